@@ -1,0 +1,75 @@
+''' <summary>
+''' A view whose schema is kept in the inherited property bag under the key "Schema".
+''' </summary>
+Public Class DBView
+    Inherits DBBase
+    Implements IDBView
+
+
+#Region "Friend Code"
+
+    ''' <summary>
+    ''' Friend, so only this assembly can create a view and bind it to its database.
+    ''' </summary>
+    Friend Sub New(ByVal MyServer As DBDatabase)
+        mvarDBDatabase = MyServer
+    End Sub
+
+#End Region
+
+#Region "IServerDBObject"
+
+    Protected mvarDBDatabase As DBDatabase
+
+    Public ReadOnly Property DBDatabase() As DBDatabase Implements IDBView.DBDatabase
+        Get
+            Return mvarDBDatabase
+        End Get
+    End Property
+
+
+#End Region
+
+
+    Public Property Schema() As String Implements IDBView.Schema
+        Get
+            Dim prop As DBProperty
+            Dim ret_val As String
+
+            prop = Me.DBProperties("Schema")
+
+            ' A missing property or a Nothing value both yield an empty string, so the getter
+            ' never returns Nothing.
+            If (prop IsNot Nothing AndAlso prop.Value IsNot Nothing) Then
+                ret_val = CType(prop.Value, String)
+            Else
+                ret_val = String.Empty
+            End If
+
+            Return ret_val
+        End Get
+        Set(ByVal Value As String)
+            SetProperty("Schema", GetType(String), Value)
+        End Set
+    End Property
+
+    Public Overrides ReadOnly Property UniqueName() As String Implements IDBView.UniqueName
+        Get
+            Dim blnUseSchema As Boolean
+            Dim strRet As String
+
+            ' Schema "dbo" with Name "Orders" gives "dbo.Orders"; an empty schema gives just
+            ' "Orders".
+            blnUseSchema = Not (String.IsNullOrEmpty(Me.Schema))
+
+            If (blnUseSchema) Then
+                strRet = Me.Schema + "." + Me.Name
+            Else
+                strRet = Me.Name
+            End If
+
+            Return strRet
+        End Get
+    End Property
+
+End Class

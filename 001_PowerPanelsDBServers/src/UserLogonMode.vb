@@ -1,0 +1,7 @@
+''' <summary>
+''' Integrated means Windows domain security; Standard relies on the stored user and password.
+''' </summary>
+Public Enum UserLogonMode As Integer
+    Integrated = 0
+    Standard = 1
+End Enum

@@ -1,0 +1,5 @@
+Namespace Connectors.Olap
+Partial Public Class DAXFunctionsClient
+
+End Class
+End Namespace

@@ -1,0 +1,32 @@
+Namespace Olap.Data
+#Region "Option Parameters"
+
+
+    ''' <summary>
+    ''' Member Option Enum
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Enum MemberOption
+        ''' <summary>
+        ''' Values are explicit from 0 to 15. Option_None is 0 and so the value of an unset field.
+        ''' </summary>
+        Option_None = 0
+        Option_Children = 1
+        Option_Descendants = 2
+        Option_Filter = 3
+        Option_PrevMember = 4
+        Option_NextMember = 5
+        Option_LastPeriods = 6
+        Option_FirstChild = 7
+        Option_FirstSibling = 8
+        Option_LastChild = 9
+        Option_LastSibling = 10
+        Option_InnerFunction = 11
+        Option_Aggregate = 12
+        Option_SearchConditions = 13
+        Option_OpeningPeriod = 14
+        Option_ClosingPeriod = 15
+
+    End Enum
+#End Region
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Olap.Data
+Partial Public Class PivotData
+
+End Class
+End Namespace

@@ -1,0 +1,134 @@
+Namespace Olap.Data
+    Partial Public Class PivotData
+        Implements IPivotData
+
+        ''' <summary>
+        ''' Returns the query for the axis that gets the Extract; any other axis value leaves it
+        ''' empty. The hierarchies are joined into the Extract's list.
+        ''' </summary>
+        Public Function GetMdx(ByRef MyHeirarchies As Common.Strings.CPStrings, ByVal MyPivotAxis As PivotAxisIndex) As String
+            Dim MDX As String = ""
+            Dim PropertySet As String = ""
+            Dim HeirarchyList As String = ""
+            Dim Ndx As Integer
+
+            ' Any exception is swallowed, and the text built so far is returned without
+            ' formatting. For example, Rows with no pivot axes gives "SELECT|".
+            Try
+                Select Case MyPivotAxis
+
+                    Case PivotAxisIndex.Columns
+                        ' *******************************
+                        ' Create the Sets (WITH Clause)
+                        ' *******************************
+                        If WithClause <> "" Then
+                            MDX &= "WITH|" & WithClause & "|"
+                        End If
+
+                        ' *******************************
+                        ' Create the Extract (SELECT & ON AXIS)
+                        ' *******************************
+                        MDX &= "SELECT|"
+                        If NonEmptyColumns Then
+                            MDX &= "NON EMPTY|"
+                        End If
+                        If PivotAxes.Count > 0 Then
+                            MDX &= "Extract|"
+                            MDX &= "(|"
+                            MDX &= PivotAxes(0).CrossJoinMdx & "|"
+                            ' Only the extracted axis contributes member properties. Axis 1 adds
+                            ' none here.
+                            PropertySet &= PivotAxes(0).GetPropertyMdx(True)
+                            MDX &= ",|"
+                            HeirarchyList = ""
+                            ' Comma-joined without spaces, e.g. two names "A" and "B" give "A,B".
+                            For Ndx = 0 To MyHeirarchies.Count - 1
+                                If HeirarchyList <> "" Then
+                                    HeirarchyList &= ","
+                                End If
+                                HeirarchyList &= MyHeirarchies(Ndx)
+                            Next
+                            MDX &= HeirarchyList & "|"
+                            MDX &= ")|"
+                            If PropertySet <> "" Then
+                                ' The property clause must sit after the Extract's closing
+                                ' parenthesis and before ON AXIS(0).
+                                MDX &= GetDimensionPropertyClause(PropertySet, MyHeirarchies, "")
+                            End If
+                            MDX &= "ON AXIS(0)|"
+                        End If
+                        ' The other axis is emitted as its plain set, not the cross join.
+                        If PivotAxes.Count > 1 Then
+                            MDX &= ",|"
+                            MDX &= PivotAxes(1).SetMdx & "|"
+                            MDX &= "ON AXIS(1)|"
+                        End If
+
+                        MDX &= "FROM|"
+                        MDX &= FromClause & "|"
+                        If WhereClause <> "" Then
+                            ' WHERE is last, so it takes no trailing separator.
+                            MDX &= "WHERE|" & WhereClause
+                        End If
+                        MDX = FormatMdx(MDX)
+
+                    Case PivotAxisIndex.Rows
+                        ' *******************************
+                        ' Create the Sets (WITH Clause)
+                        ' *******************************
+                        If WithClause <> "" Then
+                            MDX &= "WITH|" & WithClause & "|"
+                        End If
+
+                        ' *******************************
+                        ' Create the Extract (SELECT & ON AXIS)
+                        ' *******************************
+                        MDX &= "SELECT|"
+                        ' Axis 0 is read without a count check, so Rows needs at least one pivot
+                        ' axis.
+                        MDX &= PivotAxes(0).SetMdx & "|"
+                        ' No trailing separator here. The comma below supplies the break when a
+                        ' second axis follows.
+                        MDX &= "ON AXIS(0)"
+                        If PivotAxes.Count > 1 Then
+                            MDX &= ",|"
+                            ' NON EMPTY applies only to the extracted row axis.
+                            If NonEmptyRows Then
+                                MDX &= "NON EMPTY|"
+                            End If
+                            MDX &= "Extract|"
+                            MDX &= "(|"
+                            MDX &= PivotAxes(1).CrossJoinMdx & "|"
+                            PropertySet &= PivotAxes(1).GetPropertyMdx(True)
+                            MDX &= ",|"
+                            HeirarchyList = ""
+                            For Ndx = 0 To MyHeirarchies.Count - 1
+                                If HeirarchyList <> "" Then
+                                    HeirarchyList &= ","
+                                End If
+                                HeirarchyList &= MyHeirarchies(Ndx)
+                            Next
+                            MDX &= HeirarchyList & "|"
+                            MDX &= ")|"
+                            If PropertySet <> "" Then
+                                MDX &= GetDimensionPropertyClause(PropertySet, MyHeirarchies, "")
+                            End If
+                            MDX &= "ON AXIS(1)|"
+                        End If
+
+                        MDX &= "FROM|"
+                        MDX &= FromClause & "|"
+                        If WhereClause <> "" Then
+                            MDX &= "WHERE|" & WhereClause
+                        End If
+                        MDX = FormatMdx(MDX)
+
+                End Select
+            Catch ex As Exception
+            End Try
+
+            Return MDX
+        End Function
+
+    End Class
+End Namespace

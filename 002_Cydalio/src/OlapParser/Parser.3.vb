@@ -1,0 +1,238 @@
+Imports Cydalio.Common
+Imports Cydalio.Connectors
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.Olap.Data.LogicalOperatorEnum
+Imports Cydalio.Cvwith.OtherFunctions
+Imports Cydalio.Common.Strings
+Imports Cydalio.Olap.Data.ParallelPeriodOption
+
+Namespace OlapParser
+Partial Public Class Parser
+
+    ''' <summary>
+    ''' Rebuilds the per-hierarchy member lists from mvarParserObjects, turning each object into a
+    ''' ParserMember and attaching any WITH expression it carries.
+    ''' </summary>
+    Friend Sub ExtractParserObjects()
+
+        ' The three MDX strings are reset before the early exits, so an empty object list still
+        ' leaves them empty.
+        mvarSelectMdx = String.Empty
+        mvarWithMdx = String.Empty
+        mvarWithSet = String.Empty
+
+        If Me.ParserObjects Is Nothing OrElse Me.ParserObjects.Count <= 0 Then Exit Sub
+        If mvarParserObjects Is Nothing OrElse mvarParserObjects.Count <= 0 Then Exit Sub
+
+
+        Dim MyHierarchy As Hierarchy
+        Dim MyNonFlattenedHierarchy As ParserHierarchy
+
+        Dim MyParserObject As ParserObject
+        Dim MyHierarchyItemText As String
+        Dim MyHierarchyName As String
+        Dim MyParserObjectType As ParserObjectEnum
+        Dim MyFunction As String
+        Dim MySwitch As Boolean
+        Dim MySwitch1 As Boolean
+        Dim IsMemberVisible As Boolean
+        Dim MyMember As ParserMember
+
+        MySwitch1 = False
+
+        For Each MyParserObject In mvarParserObjects
+            If MyParserObject Is Nothing OrElse MyParserObject.Hierarchy Is Nothing Then Continue For
+            ' Objects on the same hierarchy share one ParserHierarchy, looked up by UniqueName, so
+            ' their members collect in a single Items list.
+            mvarParserHierarchies.AddIfNotExists(MyParserObject.Hierarchy)
+            MyNonFlattenedHierarchy = mvarParserHierarchies(MyParserObject.Hierarchy.UniqueName)
+            If MyNonFlattenedHierarchy Is Nothing Then Continue For
+            MyHierarchyItemText = ""
+
+            MyHierarchyName = ""
+            MyParserObjectType = ParserObjectEnum.Undefined
+
+            MyFunction = String.Empty
+            IsMemberVisible = True
+
+            MyHierarchyItemText = MyParserObject.GetDisplayText
+            MyHierarchyName = MyParserObject.Name
+            Select Case MyParserObject.ObjectType
+                Case OlapObjectEnum.Hierarchy
+                    MyParserObjectType = ParserObjectEnum.Hierarchy
+                Case OlapObjectEnum.Level
+                    MyParserObjectType = ParserObjectEnum.Level
+                Case OlapObjectEnum.Member
+                    MyParserObjectType = ParserObjectEnum.Member
+                Case OlapObjectEnum.Measure
+                    MyParserObjectType = ParserObjectEnum.Measure
+                    ' The exact type match means only a Measure itself, not a derived type,
+                    ' passes; only user-defined measures supply an expression.
+                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(Measure) Then
+                        MySwitch = ((CType(MyParserObject.TheObject, Measure)).MeasureScope = MeasureScopeEnum.UserDefined)
+                        If MySwitch Then MyFunction = CType(MyParserObject.TheObject, Measure).WithMemberExpression
+                    End If
+                Case OlapObjectEnum.MeasureGroup
+                    MyParserObjectType = ParserObjectEnum.MeasureGroup
+                Case OlapObjectEnum.KPIMember
+                    MyParserObjectType = ParserObjectEnum.KPIMember
+                Case OlapObjectEnum.PivotMember
+                    MyParserObjectType = ParserObjectEnum.PivotMember
+                Case OlapObjectEnum.CVMember
+                    MyParserObjectType = ParserObjectEnum.CVMember
+                Case OlapObjectEnum.PivotMeasure
+                    MyParserObjectType = ParserObjectEnum.PivotMeasure
+                Case OlapObjectEnum.CalculatedMember
+                    MyParserObjectType = ParserObjectEnum.CalculatedMember
+                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CalculatedMember) Then
+                        ' Non-normal calculated members are never counted and carry no expression
+                        ' here; the flag defers them to ProcessSpecialMembers after the loop.
+                        MySwitch = Not ((CType(MyParserObject.TheObject, CalculatedMember)).Type = CalculatedMemberType.Normal)
+                        If MySwitch Then
+                            IsMemberVisible = False
+                            MySwitch1 = True
+                        Else
+
+                            ' For normal calculated members, AllowCount follows IsMDXFunction
+                            ' rather than staying true.
+                            IsMemberVisible = CType(MyParserObject.TheObject, CalculatedMember).IsMDXFunction
+
+                            MyFunction = CType(MyParserObject.TheObject, CalculatedMember).WithMemberExpression(Nothing, "", "", Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
+
+                        End If
+
+
+                    End If
+
+                Case OlapObjectEnum.CalculatedSet
+                    MyParserObjectType = ParserObjectEnum.CalculatedSet
+                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CalculatedSet) Then
+                        MyFunction = CType(MyParserObject.TheObject, CalculatedSet).CalculatedSetExpression
+                        IsMemberVisible = CType(MyParserObject.TheObject, CalculatedSet).IsMdxFunction
+                    End If
+                Case OlapObjectEnum.CVRangeMember
+                    MyParserObjectType = ParserObjectEnum.CVRangeMember
+                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CVRangeMember) Then
+                        MyFunction = CType(MyParserObject.TheObject, CVRangeMember).RangeFormula
+                    End If
+                Case OlapObjectEnum.CVTimeMember
+                    MyParserObjectType = ParserObjectEnum.CVTimeMember
+                    If MyParserObject.TheObject Is Nothing Then Exit Select
+                    If MyParserObject.TheObject.GetType IsNot GetType(CVTimeMember) Then Exit Select
+                    Dim MyCVTimeMember As CVTimeMember
+                    MyCVTimeMember = MyParserObject.TheObject
+                    ' When both start and end parallel periods exist, only the start option is
+                    ' checked, and GetParallelPeriod is used. The end option matters only when
+                    ' there is no start period.
+                    If MyCVTimeMember.ParallelStart.Count > 0 AndAlso MyCVTimeMember.ParallelEnd.Count > 0 Then
+                        If MyCVTimeMember.ParallelStartOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.GetParallelPeriod()
+                        End If
+                    ElseIf MyCVTimeMember.ParallelStart.Count > 0 Then
+                        If MyCVTimeMember.ParallelStartOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.GetParallelPeriod()
+                        End If
+                    ElseIf MyCVTimeMember.ParallelEnd.Count > 0 Then
+                        If MyCVTimeMember.ParallelEndOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.GetParallelEndPeriod()
+                        End If
+                    End If
+                Case OlapObjectEnum.CVMdxMember
+                    MyParserObjectType = ParserObjectEnum.CVMdxMember
+                Case OlapObjectEnum.NamedSet
+                    MyParserObjectType = ParserObjectEnum.NamedSet
+                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(NamedSet) Then
+                        Dim MyNamedSet As NamedSet
+                        MyNamedSet = MyParserObject.TheObject
+                        ' For a named set spanning several hierarchies, the other hierarchies are
+                        ' registered with no items so they appear in the list. The member itself
+                        ' goes only under the object's own hierarchy.
+                        If MyNamedSet.Hierarchies.Count > 1 Then
+                            For Each MyHierarchy In MyNamedSet.Hierarchies
+                                MySwitch = Not String.Equals(MyHierarchy.UniqueName, MyNonFlattenedHierarchy.Hierarchy.UniqueName)
+                                If MySwitch Then mvarParserHierarchies.AddIfNotExists(New ParserHierarchy(MyHierarchy))
+                            Next
+                        End If
+
+                        ' Global named sets get no WithExpression; only other scopes carry their
+                        ' expression on the member.
+                        MySwitch = Not (MyNamedSet.ScopeType = NamedSetScopeType.Global)
+                        If MySwitch Then MyFunction = MyNamedSet.NamedSetExpression
+                    End If
+                Case Else
+
+            End Select
+
+            ' A member is added for every object with a hierarchy, including types that fall to
+            ' Case Else and stay Undefined.
+            MyMember = New ParserMember(MyHierarchyItemText, MyHierarchyName, MyParserObjectType, False)
+
+            MyMember.Visible = MyParserObject.Visible
+
+            MyMember.AllowCount = IsMemberVisible
+            ' A null, empty or whitespace-only function leaves WithExpression unset.
+            MySwitch = Not Functions.IsNullOrWhitespace(MyFunction)
+
+            'Single Member CalculatedMember, CalculatedSet, NamedSet
+            If MySwitch Then MyMember.WithExpression = MyFunction
+
+            MyNonFlattenedHierarchy.Items.Add(MyMember)
+        Next
+
+        If mvarParserHierarchies Is Nothing Then Exit Sub
+        If mvarParserHierarchies.Count <= 0 Then Exit Sub
+
+        ' This runs once, after every member is in place, and only if a non-normal calculated
+        ' member was seen.
+        If MySwitch1 Then Me.ProcessSpecialMembers()
+
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds the hierarchies after new hierarchy names are added, then restores settings and,
+    ''' for interleaved layouts, earlier items from a snapshot.
+    ''' </summary>
+    Public Sub OrganizeHierarchies(ByVal MyHierarchies As Cydalio.Common.Strings.CVStrings)
+        Dim MyTempParserHierarchies As ParserHierarchies
+        Dim MyParserHierarchyItem As ParserFunction
+        Dim MySwitch As Boolean
+
+        MyTempParserHierarchies = Nothing
+        MySwitch = Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0
+        ' The snapshot must be taken before Clear, because the rebuild discards the current items.
+        If MySwitch Then MyTempParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsInterleaved, True)
+
+        mvarParserObjects = mvarParserObjects.Add(MyHierarchies)
+        Me.ParserHierarchies.Clear()
+        Me.ExtractParserObjects()
+
+        MySwitch = Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0
+        ' If the rebuild yields no hierarchies, neither settings nor earlier items are restored.
+        If Not MySwitch Then Exit Sub
+
+        ' The snapshot can be Nothing here when there were no hierarchies before.
+        Me.ApplyHierarchySettings(MyTempParserHierarchies)
+
+        ' Earlier items are carried over only when the previous layout was interleaved.
+        MySwitch = MyTempParserHierarchies IsNot Nothing AndAlso MyTempParserHierarchies.Count > 0 AndAlso MyTempParserHierarchies.IsInterleaved
+        If Not MySwitch Then Exit Sub
+
+        ' Old items are cloned and appended after the new ones. Hierarchies missing from the
+        ' rebuilt set lose their old items.
+        For Each MyParserHierarchy As ParserHierarchy In MyTempParserHierarchies
+            If MyParserHierarchy.Items.Count > 0 Then
+                If Not Me.ParserHierarchies(MyParserHierarchy.UniqueName) Is Nothing Then
+
+
+                    For Each MyParserHierarchyItem In MyParserHierarchy.Items
+                        Me.ParserHierarchies(MyParserHierarchy.UniqueName).Items.Add(CType(MyParserHierarchyItem.Clone(), ParserFunction))
+                    Next
+                End If
+            End If
+        Next
+
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,21 @@
+''' <summary>
+''' Report Chart Types
+''' </summary>
+''' <remarks></remarks>
+Public Enum CurrentMemberGraphType
+
+    ''' <summary>
+    ''' The values are implicit, from PowerGraph = 0 to TrendValues = 8. Inserting a member shifts
+    ''' all later values.
+    ''' </summary>
+    PowerGraph
+    RankData
+    TrendData
+    TrendRank
+    Segments
+    Pareto
+    RankTrend
+    ActualValues
+    TrendValues
+
+End Enum

@@ -1,0 +1,7 @@
+Public Enum PanelDirection
+    ''' <summary>
+    ''' Horizontal = 0 is the default when no direction is set.
+    ''' </summary>
+    Horizontal
+    Vertical
+End Enum

@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no members of its own beyond those inherited from Object.
+''' </summary>
+Public Class PivotStaticCell
+
+End Class

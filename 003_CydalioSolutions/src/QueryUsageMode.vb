@@ -1,0 +1,12 @@
+Public Enum QueryUsageMode
+    ''' <summary>
+    ''' Pivot = 0 is the default. A WebBrowser reports Pivot until its Friend setter is used.
+    ''' </summary>
+    Pivot
+    SnapShot
+    Both
+    RankDistribution
+    RankStatistics
+    Segmentation
+    DAX
+End Enum

@@ -1,0 +1,45 @@
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Common.Win
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Analysis.Charting
+
+Namespace BIAnalysis.RankStability
+    Partial Public Class RSMemberSource
+        Inherits UserControl
+        Implements IColorSchema
+
+        Public Sub New(ByVal MyColorSchema As ColorSchemaEnum)
+
+            ' This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            ' Add any initialization after the InitializeComponent() call.
+            Me.dtpBegin.Format = DateTimePickerFormat.Custom
+
+            Me.WaitIndicator1.Visible = False
+
+            ' Runs after InitializeComponent so the designer-created controls exist when the
+            ' scheme is applied.
+            setColorSchema(MyColorSchema)
+        End Sub
+
+        ''' <summary>
+        ''' Removes every row and column, fixed ones included; exceptions are swallowed, so a grid
+        ''' may stay partly cleared.
+        ''' </summary>
+        Private Sub ClearGrid(ByVal GridControl As C1FlexGrid)
+            Try
+                GridControl.Cols.Count = 0
+                GridControl.Cols.Fixed = 0
+                GridControl.Rows.Count = 0
+                GridControl.Rows.Fixed = 0
+                GridControl.EndUpdate()
+            Catch ex As Exception
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,64 @@
+Namespace Olap.Data
+Public Class PivotGraphLabels
+    Inherits List(Of PivotGraphLabel)
+
+    ''' <summary>
+    ''' Appends only when no entry has the same key (compared without case) and the same Index.
+    ''' Returns the new position; otherwise returns IndexOf for the passed label.
+    ''' </summary>
+    Public Overloads Function Add(ByVal MyCategory As PivotGraphLabel) As Integer
+
+        Dim Index As Integer
+
+        If (Not CheckingExistingItem(MyCategory.Key, MyCategory.Index)) Then
+            Insert(Count, MyCategory)
+            Index = Count - 1
+        Else
+            Index = IndexOf(MyCategory)
+        End If
+
+        Return Index
+    End Function
+    Private Function CheckingExistingItem(ByVal Key As String, ByVal MyIndex As Integer) As Boolean
+        Dim Cancel As Boolean
+        Cancel = Count <= 0
+        If (Cancel) Then
+            Return False
+        End If
+
+        Dim MyCategory As PivotGraphLabel
+        For Each MyCategory In Me
+            Cancel = MyCategory.Key.ToUpper.Equals(Key.ToUpper) AndAlso MyCategory.Index = MyIndex
+            If (Cancel) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+    ''' <summary>
+    ''' Matches on key alone, ignoring case and Index, so the first same-key label wins. Returns
+    ''' Nothing when none match.
+    ''' </summary>
+    Default Public Overloads ReadOnly Property Item(ByVal MyKey As String) As PivotGraphLabel
+        Get
+            Dim Cancel As Boolean
+            Dim MyCategory As PivotGraphLabel
+
+            Cancel = Count <= 0
+            If (Cancel) Then
+                Return Nothing
+            End If
+
+            For Each MyCategory In Me
+                Cancel = MyCategory.Key.ToUpper.Equals(MyKey.ToUpper)
+                If (Cancel) Then
+                    Return MyCategory
+                End If
+            Next
+
+            Return Nothing
+        End Get
+    End Property
+
+End Class
+End Namespace

@@ -1,0 +1,214 @@
+Option Strict Off
+
+Imports Cydalio.Common.Constants
+Imports System.ComponentModel
+Imports Cydalio.Common
+Imports C1.Win.C1Input
+Imports Cydalio.Common.enums
+Imports Cydalio.DBServer
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Connectors
+Imports System.Windows.Forms
+Imports Cydalio.MarketData
+
+Namespace Win.OLAP
+
+    Partial Public Class CubeObjectsSource
+        Inherits TreeView
+        Implements IColorSchema
+        Implements ISuperToolTip
+        Implements ILicense
+
+#Region "A) ----------- Drag & Drop ------------ "
+
+        ''' <summary>
+        ''' Starts a drag only for a left-button drag of a tree node that maps to one of six cube
+        ''' object kinds. Anything else is ignored.
+        ''' </summary>
+        Protected Overridable Sub OnItemDragForRankAnalysis(ByVal MyEvent As ItemDragEventArgs)
+            Dim DraggedObj As Object
+            If (MyEvent.Button <> MouseButtons.Left) Then
+                Return
+            Else
+                ' Exact type match: an item of a class derived from TreeNode does not start a
+                ' drag.
+                If (MyEvent.Item.GetType() IsNot GetType(TreeNode)) Then
+                    Return
+                Else
+                    Dim AMsg As System.Windows.Forms.TreeNode
+                    Dim dataobj1, dataobj2, dataobj3, dataobj4, dataobj5, dataobj6 As DataObject
+                    Dim dragdropeffect1, dragdroeffet2, dragdroeffet3, dragdroeffet4, dragdroeffet5, dragdroeffet6 As DragDropEffects
+
+                    AMsg = CType(MyEvent.Item, TreeNode)
+                    ' Nodes with no cube object, such as grouping nodes, return here without
+                    ' starting a drag.
+                    DraggedObj = CubeObjectsSource.GetCubeObjectForNode(AMsg)
+                    If DraggedObj Is Nothing Then
+                        Return
+                    End If
+
+                    ' Types are compared exactly, so a subclass of any listed kind starts no drag.
+                    ' Every kind is offered as Copy, so the tree keeps its node. DoDragDrop does
+                    ' not return until the drop ends.
+                    Select Case True
+                        Case DraggedObj.GetType() Is GetType(Level)
+                            dataobj1 = New DataObject()
+                            dragdropeffect1 = DragDropEffects.Copy
+                            PutObjectInString(dataobj1, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj1, dragdropeffect1)
+                        Case DraggedObj.GetType() Is GetType(Member)
+                            dataobj2 = New DataObject()
+                            dragdroeffet2 = DragDropEffects.Copy
+                            PutObjectInString(dataobj2, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj2, dragdroeffet2)
+                        Case DraggedObj.GetType() Is GetType(Measure)
+                            dataobj3 = New DataObject()
+                            dragdroeffet3 = DragDropEffects.Copy
+                            PutObjectInString(dataobj3, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj3, dragdroeffet3)
+                        Case DraggedObj.GetType() Is GetType(CVMember)
+                            dataobj4 = New DataObject()
+                            dragdroeffet4 = DragDropEffects.Copy
+                            PutObjectInString(dataobj4, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj4, dragdroeffet4)
+                        Case DraggedObj.GetType() Is GetType(CalculatedSet)
+                            dataobj5 = New DataObject()
+                            dragdroeffet5 = DragDropEffects.Copy
+                            PutObjectInString(dataobj5, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj5, dragdroeffet5)
+                        Case DraggedObj.GetType() Is GetType(NamedSet)
+                            dataobj6 = New DataObject()
+                            dragdroeffet6 = DragDropEffects.Copy
+                            PutObjectInString(dataobj6, DraggedObj.GetType(), DraggedObj)
+                            Me.DoDragDrop(dataobj6, dragdroeffet6)
+                    End Select
+
+                End If
+            End If
+        End Sub
+
+#End Region
+
+#Region "ISuperToolTip Properties"
+
+        ''' <summary>
+        ''' Always read from the hosting form. Values assigned here are discarded.
+        ''' </summary>
+        Public Overridable Property ShowToolTips() As Boolean Implements ISuperToolTip.ShowToolTips
+            Get
+                Dim ParentForm As Form
+                Dim IsMarketDataInstalled As Boolean
+
+                Dim TypeToCheck As Type = Nothing
+
+                ' When the form is Nothing or does not implement ISuperToolTip, tooltips are
+                ' reported as off.
+                ParentForm = Utils.GetParentForm(Me)
+                If Not ParentForm Is Nothing Then
+                    ' GetInterface returns Nothing when the form's type does not implement the
+                    ' interface. That is why the cast further down only runs after this check.
+                    TypeToCheck = ParentForm.GetType.GetInterface(GetType(ISuperToolTip).FullName)
+                End If
+
+                Dim IsISuperToolTip As Boolean
+
+                If TypeToCheck Is Nothing Then
+                    IsISuperToolTip = False
+                Else
+                    IsISuperToolTip = TypeToCheck.IsInterface
+                End If
+
+                If (ParentForm Is Nothing) OrElse (Not IsISuperToolTip) Then
+                    IsMarketDataInstalled = False
+                Else
+                    IsMarketDataInstalled = CType(ParentForm, ISuperToolTip).ShowToolTips
+                End If
+
+                Return IsMarketDataInstalled
+            End Get
+            Set(ByVal value As Boolean)
+
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Hands back the form's tooltip provider, so the tree and its form share one instance. It
+        ''' is Nothing when the form cannot supply one, so callers must check before use.
+        ''' </summary>
+        Public Overridable Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
+            Get
+                Dim FormI As ISuperToolTip
+                Dim ParentForm As Form
+                Dim TypeToCheck As Type = Nothing
+                Dim Result As C1.Win.C1SuperTooltip.C1SuperTooltip
+
+                ParentForm = Utils.GetParentForm(Me)
+                If Not ParentForm Is Nothing Then
+                    TypeToCheck = ParentForm.GetType.GetInterface(GetType(ISuperToolTip).FullName)
+                End If
+
+                Dim IsISuperToolTip As Boolean
+
+                If TypeToCheck Is Nothing Then
+                    IsISuperToolTip = False
+                Else
+                    IsISuperToolTip = TypeToCheck.IsInterface
+                End If
+
+                If (Not ParentForm Is Nothing) AndAlso (IsISuperToolTip) Then
+                    FormI = CType(ParentForm, ISuperToolTip)
+                    Result = FormI.C1SuperTooltip
+                Else
+                    Result = Nothing
+                End If
+                Return Result
+            End Get
+            Set(ByVal value As C1.Win.C1SuperTooltip.C1SuperTooltip)
+
+            End Set
+        End Property
+
+
+#End Region
+
+        ''' <summary>
+        ''' The licence level always comes from the hosting form. Assignments are discarded.
+        ''' </summary>
+        Public Overridable Property License() As LicenseEnum Implements ILicense.License
+            Get
+                Dim ParentForm As Form
+                Dim TypeToCheck As Type = Nothing
+                ParentForm = Utils.GetParentForm(Me)
+
+                If Not ParentForm Is Nothing Then
+                    TypeToCheck = ParentForm.GetType.GetInterface(GetType(ILicense).FullName)
+                End If
+                Dim IsILicense As Boolean
+
+                If TypeToCheck Is Nothing Then
+                    IsILicense = False
+                Else
+                    IsILicense = TypeToCheck.IsInterface
+                End If
+
+                ' Without a form that implements ILicense, the level falls back to
+                ' LicenseEnum.TimerContol.
+                If (ParentForm Is Nothing) OrElse (Not IsILicense) Then
+                    Return LicenseEnum.TimerContol
+                End If
+
+                Dim lic As ILicense
+                lic = CType(ParentForm, ILicense)
+                Return (lic.License)
+            End Get
+            Set(ByVal value As LicenseEnum)
+
+            End Set
+
+        End Property
+
+
+    End Class
+
+
+End Namespace

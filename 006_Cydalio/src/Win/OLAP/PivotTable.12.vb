@@ -1,0 +1,140 @@
+Imports Cydalio.Common
+Imports Cydalio.DBServer
+Imports Cydalio.DBServer.ExportObject
+Imports Cydalio.OlapParser
+Imports Cydalio.Win.Controls
+Imports Cydalio.Common.Modules
+Imports Cydalio.Win.Controls.PrintContainer
+Imports Cydalio.Olap.Data
+Imports Cydalio.Olap.Data.Managers
+
+Namespace Win.OLAP
+Partial Public MustInherit Class PivotTable
+    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+    Implements Cydalio.Olap.Data.IPivotStyle, Cydalio.Olap.Data.IPivotProperty, Cydalio.Olap.Data.IOlapInfo, Cydalio.Common.ILocalization, Cydalio.Solutions.IQueryHistory, Cydalio.Solutions.IQuery, Cydalio.Common.IColorSchema, Cydalio.Solutions.IQueryPivot, IPivotTableStyle, ISparklineInfo, Cydalio.Common.ILicense, INewWindow, Cydalio.Common.ISuperToolTip, IPivotTable, Cydalio.Common.IImageList, Cydalio.Solutions.IQueryStatistics
+
+
+    ''' <summary>
+    ''' fill the data in grid ,after drawing grid and change top row
+    ''' </summary>
+    ''' <param name="IsInternalQuery"></param>
+    ''' <remarks></remarks>
+    Protected Overridable Sub DisplayResults(Optional ByVal IsInternalQuery As Boolean = False)
+        Try
+            'set to false because some grid update not repaint completly when change value so
+            'value repaint when scrolling,thus causing to display culmns subtotals
+            mvarIsDrawn = False
+            If Me.DisplayMode = Cydalio.Olap.Data.PivotDisplayMode.Simple Then
+                DisplayResultsSimple(IsInternalQuery)
+
+
+                Return
+            ElseIf Me.DisplayMode = Cydalio.Olap.Data.PivotDisplayMode.Table Then
+                DisplayResultsTable(IsInternalQuery)
+                Return
+            Else
+                ' Any mode other than Simple or Table is drawn as a pivot.
+                DisplayResultsPivot(IsInternalQuery)
+            End If
+
+        Finally
+            ' This runs on every exit, including the early Returns after the Simple and Table
+            ' branches and any exception, so the grid is always marked drawn again.
+            mvarIsDrawn = True
+        End Try
+    End Sub
+
+
+    Public Overridable Sub DoDimensionSourceRequest(ByVal MyProperty As CubeObjectsSourceEnum, ByRef MyData As Object)
+
+
+    End Sub
+
+
+    Protected Overridable Sub OnShowAs(ByVal MyMode As PivotShowMode)
+
+
+    End Sub
+
+    Protected Overridable Sub OnRemoveAs(ByVal MyMode As PivotShowMode)
+
+
+    End Sub
+
+
+    Private Sub SetHierarchyDisplayMode(ByVal MyMode As PivotDisplayMode)
+        Dim _DimensionHasTotal As Boolean = False
+        ' Errors are swallowed here, so hierarchies switched before a failure stay switched, and
+        ' the flag keeps whatever it had reached.
+        Try
+            For Each hierarchy As ParserHierarchy In mvarParserBuilder.Rows
+                If hierarchy.DisplayMode <> MyMode Then
+                    hierarchy.DisplayMode = MyMode
+                    _DimensionHasTotal = True
+                End If
+            Next
+            For Each hierarchy As ParserHierarchy In mvarParserBuilder.Cols
+
+                If hierarchy.DisplayMode <> MyMode Then
+                    hierarchy.DisplayMode = MyMode
+                    _DimensionHasTotal = True
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+
+        ' The pivot data hierarchies are only synced when at least one parser hierarchy on rows or
+        ' columns actually changed mode.
+        If _DimensionHasTotal = False Then Exit Sub
+
+        Try
+            For Each mHierarchy As PivotHierarchy In Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Columns).Hierarchies
+                If mHierarchy.DisplayMode = MyMode Then Continue For
+                mHierarchy.DisplayMode = MyMode
+            Next
+            ' The rows axis is only touched when more than one axis exists and it has hierarchies;
+            ' the columns axis is indexed without this check.
+            If Me.PivotData.Axis.Count > 1 AndAlso _
+               Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Rows).Hierarchies.Count > 0 Then
+                For Each mHierarchy As PivotHierarchy In Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Rows).Hierarchies
+                    If mHierarchy.DisplayMode = MyMode Then Continue For
+                    mHierarchy.DisplayMode = MyMode
+                Next
+            End If
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
+
+    ''' <summary>
+    ''' this property is used to let you change the height of rows according to result grid 
+    ''' this is usefull change the height of second heading
+    ''' </summary>
+    ''' <value></value>
+    ''' <remarks></remarks>
+    Protected Property FixedRowHeight() As Integer
+        Get
+            ' -1 means no fixed height, both without print controls and when the property is
+            ' unset.
+            If Not Me.HasPrintControls Then
+                Return -1
+            End If
+            Dim Prop As PivotProperty = Me.MasterProperty("FixedRowHeight")
+            If Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing Then
+                Return Prop.Value
+            Else
+                Return -1
+            End If
+        End Get
+        Set(ByVal value As Integer)
+            ' Without print controls the value is discarded, so a later read still returns -1.
+            If Not Me.HasPrintControls Then
+                Exit Property
+            End If
+            Me.MasterProperty("FixedRowHeight", GetType(Integer)) = value
+
+        End Set
+    End Property
+End Class
+End Namespace

@@ -1,0 +1,165 @@
+Imports System.Data.OleDb
+
+
+Imports Cydalio.Common
+Imports Cydalio.Olap.Design
+Imports Cydalio.Olap.Data
+Imports Cydalio.Olap.Server
+
+Imports C1.Win.C1FlexGrid
+
+Imports System.Windows.Forms
+
+Imports Cydalio.Win.Controls.Report
+
+Namespace Win.OLAP
+
+
+    Partial Public MustInherit Class PivotTable
+        Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+
+#Region " 11)	Proprietes dimension/metrics "
+
+
+#Region " 1)	Proprietes Grid & Cells "
+
+
+#Region " 1) Lirairie Papers "
+
+
+#Region " 1) Taille colonnes/lignes "
+
+        Protected Property FixedColumnWidth() As Integer
+            Get
+                ' When sizes are not kept, any stored width is ignored rather than cleared, so it
+                ' comes back if KeepColumnSizes is turned on again.
+                If Not Me.KeepColumnSizes Then
+                    ' -1 stands for no stored size.
+                    Return -1
+                End If
+
+                Dim pv As PivotProperty = Me.PivotProperties.Item("FixedColumnWidth")
+                If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
+                    Return CInt(pv.Value)
+                End If
+
+                Return -1
+
+            End Get
+
+            Set(ByVal value As Integer)
+                ' The value is dropped silently when column sizes are not kept; a later read then
+                ' returns -1.
+                If Me.KeepColumnSizes Then
+                    Me.PivotProperties("FixedColumnWidth", GetType(Integer)) = value
+                End If
+            End Set
+        End Property
+
+        Protected Property RowHeight() As Integer
+            Get
+                Dim bSkip As Boolean = Not Me.KeepRowSizes
+
+                Dim pv As PivotProperty
+                Dim nValue As Integer
+                Dim bValue As Boolean
+
+                ' bValue stays False when sizes are skipped or no value is stored, and both cases
+                ' give -1.
+                If Not bSkip Then
+                    pv = Me.PivotProperties.Item("RowHeight")
+                    If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
+
+                        nValue = CInt(pv.Value)
+                        bValue = True
+
+                    End If
+                End If
+
+                If Not bValue Then
+
+                    Return -1
+
+                End If
+
+                Return nValue
+            End Get
+            Set(ByVal value As Integer)
+                If Me.KeepRowSizes Then
+                    Me.PivotProperties("RowHeight", GetType(Integer)) = value
+                End If
+            End Set
+        End Property
+
+
+        Protected Property ColumnWidth() As Integer
+            Get
+
+                Dim v As Integer = -1
+
+                ' This shares the KeepColumnSizes switch with FixedColumnWidth, so one flag turns
+                ' both widths on or off.
+                If Me.KeepColumnSizes Then
+                    Dim pv As PivotProperty = Me.PivotProperties.Item("ColumnWidth")
+                    If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
+
+                        v = CInt(pv.Value)
+
+                    End If
+                End If
+
+                Return v
+
+            End Get
+            Set(ByVal value As Integer)
+                If Me.KeepColumnSizes Then
+                    Me.PivotProperties("ColumnWidth", GetType(Integer)) = value
+                End If
+            End Set
+        End Property
+
+        Public Property AutoResizeRows() As Boolean Implements IPivotTable.AutoResizeRows
+            Get
+                Dim pv As PivotProperty = Me.PivotProperties.Item("AutoResizeRows")
+                If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
+                    Return CBool(pv.Value)
+                End If
+
+                ' A missing flag means rows size themselves.
+                Return True
+            End Get
+            Set(ByVal MyValue As Boolean)
+                ' Auto-size flags are always saved, whatever KeepRowSizes or KeepColumnSizes say.
+                Me.PivotProperties("AutoResizeRows", GetType(Boolean)) = MyValue
+            End Set
+        End Property
+
+        Public Property AutoResizeColumns() As Boolean Implements IPivotTable.AutoResizeColumns
+            Get
+                Dim pv As PivotProperty = Me.PivotProperties.Item("AutoResizeColumns")
+                If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
+
+                    Return CBool(pv.Value)
+
+                End If
+
+                Return True
+            End Get
+            Set(ByVal MyValue As Boolean)
+                Me.PivotProperties("AutoResizeColumns", GetType(Boolean)) = MyValue
+            End Set
+        End Property
+
+#End Region
+
+
+#End Region
+
+#End Region
+
+#End Region
+
+    End Class
+
+End Namespace

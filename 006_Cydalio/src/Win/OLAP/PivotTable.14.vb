@@ -1,0 +1,244 @@
+#Region " Imports "
+Imports System.Data.SqlClient
+
+Imports Cydalio.Common
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Utilities
+
+Imports Cydalio.Solutions
+
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Connectors.Olap.Utilities
+
+Imports Cydalio.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapServer
+Imports Cydalio.OlapServer.Data
+Imports C1.Win.C1FlexGrid
+#End Region
+
+Namespace Win.OLAP
+    Partial Public MustInherit Class PivotTable
+        Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+#Region " Class Member Declarations "
+
+#End Region
+
+
+#Region " class Event functions "
+
+        Private Sub PivotTable_AfterResizeRow(EventSender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs)
+            ' Uniform heights apply only when this flag is set. Otherwise each row keeps whatever
+            ' height the user drags it to.
+            If Not Me.KeepUniformRowHeights Then Exit Sub
+
+            Select Case True
+                ' A resized header row resizes every header row, and a resized data row resizes
+                ' every data row. The two groups never affect each other.
+                Case EventArgs.Row < Me.FixedRowCount
+                    ' Updates are suspended so the grid repaints once, not once for every row
+                    ' changed.
+                    Call Me.BeginUpdate()
+                    ' 21 is the minimum height. Dragging any row below it snaps the whole group,
+                    ' the resized row included, back to 21.
+                    If Me.Rows(EventArgs.Row).Height >= 21 Then
+                        For I As Integer = Me.FirstFixedRow To Me.FixedRowCount - 1
+                            Me.Rows(I).Height = Me.Rows(EventArgs.Row).Height
+                        Next
+                        ' The new height is also stored as the group default, so rows added later
+                        ' start at the same height.
+                        Me.FixedRowHeight = Me.Rows(EventArgs.Row).Height
+                    Else
+                        ' Header rows before FirstFixedRow are left as they are.
+                        For I As Integer = Me.FirstFixedRow To Me.FixedRowCount - 1
+                            Me.Rows(I).Height = 21
+                        Next
+                        Me.FixedRowHeight = 21
+                    End If
+                    Call Me.EndUpdate()
+                Case Else
+                    Call Me.BeginUpdate()
+                    If Me.Rows(EventArgs.Row).Height >= 21 Then
+                        ' Data rows run from FixedRowCount to the last row. If there are no data
+                        ' rows, the loop does nothing and only DataRowHeight changes.
+                        For I As Integer = Me.FixedRowCount To Me.Rows.Count - 1
+                            Me.Rows(I).Height = Me.Rows(EventArgs.Row).Height
+                        Next
+                        Me.DataRowHeight = Me.Rows(EventArgs.Row).Height
+                    Else
+                        For I As Integer = Me.FixedRowCount To Me.Rows.Count - 1
+                            Me.Rows(I).Height = 21
+                        Next
+                        Me.DataRowHeight = 21
+                    End If
+                    Call Me.EndUpdate()
+            End Select
+        End Sub
+
+        Protected Overridable Sub OnMeDragDrop(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs)
+            Call Me.DropItem(EventArgs.Data.GetData(mvarDragItem))
+            mvarDragItem = String.Empty
+        End Sub
+
+        Protected Overridable Sub OnMeDragOver(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs)
+            Dim Types() As String
+            Dim I As Integer
+
+            Types = EventArgs.Data.GetFormats()
+            ' The field is reset on every DragOver, so a drag that is refused leaves nothing stale
+            ' for DragDrop to use.
+            mvarDragItem = String.Empty
+            EventArgs.Effect = DragDropEffects.None
+
+            ' Only data offering exactly one format is considered. The loop therefore copies that
+            ' single format name, which must equal the full type name of one of the cube item
+            ' types below.
+            If Types IsNot Nothing AndAlso Types.Length = 1 Then
+                For I = Types.GetLowerBound(0) To Types.GetUpperBound(0)
+                    mvarDragItem += Types(I)
+                Next
+
+                Select Case mvarDragItem
+                    Case GetType(Cydalio.Connectors.Olap.Hierarchy).FullName
+                        ' An item already in the table gets None, so the same item cannot be
+                        ' dropped twice. Anything else is offered as Copy.
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.Level).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.Member).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.Measure).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Olap.Data.PivotFilter).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.CalculatedMember).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.CalculatedSet).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case GetType(Cydalio.Connectors.Olap.NamedSet).FullName
+                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                            EventArgs.Effect = DragDropEffects.None
+                        Else
+                            EventArgs.Effect = DragDropEffects.Copy
+                        End If
+                    Case Else
+                        ' Unknown formats are refused.
+                        EventArgs.Effect = DragDropEffects.None
+                End Select
+            End If
+        End Sub
+
+        Protected Overridable Sub OnMeMouseDoubleClick(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        End Sub
+
+        Protected Overridable Sub OnMeMouseDown(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+            Dim MyPanel As SmartPanel
+
+            ' This is an exact type match, so a host whose type derives from SmartPanel is not
+            ' focused.
+            If Me.Host IsNot Nothing AndAlso Me.Host.GetType Is GetType(SmartPanel) Then
+                MyPanel = CType(Me.Host, SmartPanel)
+                Call MyPanel.Focus()
+            End If
+        End Sub
+
+        Protected Overridable Sub OnMeMouseMove(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        End Sub
+
+        Protected Overridable Sub OnMeMouseUp(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+            Dim MyAction As MouseButtons
+
+            ' Clicks are passed on only in pivot or snapshot mode, and only when there is a query
+            ' or snapshot to act on. Other modes and other buttons, such as middle, are ignored.
+            If Me.UsageMode = Solutions.QueryUsageMode.PivotTable Then
+                If Me.CurrentQuery Is Nothing Then Exit Sub
+
+                MyAction = EventArgs.Button 'remember which button was press before the mouse button come up
+                If MyAction = Windows.Forms.MouseButtons.Right Then
+                    Call Me.OnGridRightMouseUp(EventArgs)
+                ElseIf MyAction = Windows.Forms.MouseButtons.Left Then
+                    Call Me.OnGridLeftMouseUp(EventArgs)
+                End If
+            ElseIf Me.UsageMode = Solutions.QueryUsageMode.SnapshotAnalysis Then
+                If Me.CurrentSnapshot Is Nothing Then Exit Sub
+
+                MyAction = EventArgs.Button
+                If MyAction = Windows.Forms.MouseButtons.Right Then
+                    Call Me.OnGridRightMouseUpSnapShot(EventArgs)
+                ElseIf MyAction = Windows.Forms.MouseButtons.Left Then
+                    Call Me.OnGridLeftMouseUpSnapShot(EventArgs)
+                End If
+            End If
+
+        End Sub
+
+        Protected Overridable Sub OnMeMouseEnterCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs)
+        End Sub
+
+        Protected Overridable Sub OnMeMouseLeaveCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs)
+        End Sub
+
+#End Region
+
+#Region " class Overridable functions "
+
+        ''' <summary>
+        ''' These hooks do nothing here. Derived tables override them to handle clicks in each mode.
+        ''' </summary>
+        Protected Overridable Sub OnGridRightMouseUp(EventArgs As System.Windows.Forms.MouseEventArgs)
+
+        End Sub
+
+        Protected Overridable Sub OnGridLeftMouseUp(EventArgs As System.Windows.Forms.MouseEventArgs)
+
+        End Sub
+
+        Protected Overridable Sub OnGridRightMouseUpSnapShot(EventArgs As System.Windows.Forms.MouseEventArgs)
+
+        End Sub
+
+        Protected Overridable Sub OnGridLeftMouseUpSnapShot(EventArgs As System.Windows.Forms.MouseEventArgs)
+
+        End Sub
+
+#End Region
+
+#Region " class function "
+        Public Overridable Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
+
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,322 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.ComponentModel
+Imports System.Drawing
+Imports System.Windows.Forms
+
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1SuperTooltip
+
+Imports Cydalio.Common
+Imports Cydalio.Common.EnumStrings
+Imports Cydalio.DBServer
+Imports Cydalio.Math
+Imports Cydalio.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapParser
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Editors
+
+Namespace Win.OLAP
+Partial Public MustInherit Class PivotTable
+    Inherits C1FlexGrid
+    Implements IPivotTable
+    Implements IQueryStatistics
+    Implements IQueryHistory
+    Implements IPivotTableStyle
+    Implements ISuperToolTip
+    Implements IColorSchema
+    Implements IQuery
+    Implements INewWindow
+    Implements ILicense
+    Implements IPivotProperty
+    Implements IQueryPivot
+    Implements ISparklineInfo
+    Implements ILocalization
+    Implements IImageList
+    Implements IOlapInfo
+    Implements IPivotStyle
+
+#Region "  Fields  "
+
+#End Region
+
+#Region "  Public Properties  "
+
+#Region "  Settings "
+
+    Public WriteOnly Property UseCrossProductInColumns() As Boolean
+        Set(ByVal value As Boolean)
+            Dim mvarCommand As String
+            Dim mvarRebuild As Boolean
+
+            ' Nothing is changed or saved unless there is a current query with options.
+            mvarRebuild = Not Me.CurrentQuery Is Nothing AndAlso Not Me.CurrentQuery.Options Is Nothing
+
+            If Not mvarRebuild Then Exit Property
+
+            Me.CurrentQuery.Options.UseCrossProductInColumns = Not Me.CurrentQuery.Options.UseCrossProductInColumns
+
+            ' The setting is saved after the option changes, so it holds the option's new state.
+            Me.PivotProperties.SetValue("UseCrossProductInColumns", GetType(Boolean), Me.CurrentQuery.Options.UseCrossProductInColumns)
+
+            ' Column axis info is reset before the command is read, so the query below runs with
+            ' the changed column setting.
+            Me.CurrentQuery.Options.SetAxisInfo(PivotAxisIndex.ColumnAxis, False)
+
+            mvarCommand = mvarParserBuilder.FullCommand
+
+            mvarRebuild = Not String.IsNullOrEmpty(mvarCommand)
+
+            ' With an empty command the changed setting stays saved but no query runs.
+            If Not mvarRebuild Then Exit Property
+
+            Me.ExecuteQuery(mvarCommand)
+
+        End Set
+    End Property
+
+    Public Property UseGenerateInRowsColumns() As Boolean
+        Get
+            Dim mvarProperty As PivotProperty
+            Dim mvarHasValue As Boolean
+
+            mvarProperty = Me.PivotProperties("UseGenerateInRowsColumns")
+
+            mvarHasValue = (Not mvarProperty Is Nothing AndAlso Not mvarProperty.Value Is Nothing)
+
+            ' With no stored value this returns False.
+            If Not mvarHasValue Then
+                UseGenerateInRowsColumns = False
+            Else
+                UseGenerateInRowsColumns = CBool(mvarProperty.Value)
+            End If
+        End Get
+        Set(ByVal value As Boolean)
+            Me.PivotProperties.SetValue("UseGenerateInRowsColumns", GetType(Boolean), value)
+
+        End Set
+    End Property
+
+    Public Property SortCol() As Integer
+        Get
+            Dim mvarProperty As PivotProperty
+            Dim mvarReturnValue As Integer
+            Dim mvarHasValue As Boolean
+
+            mvarProperty = Me.PivotProperties("SortCol")
+
+            mvarHasValue = (Not mvarProperty Is Nothing AndAlso Not mvarProperty.Value Is Nothing)
+
+            ' With no stored value this returns -1. A stored value must convert to Integer.
+            If Not mvarHasValue Then
+                SortCol = -1
+            Else
+                mvarReturnValue = CInt(mvarProperty.Value)
+                SortCol = mvarReturnValue
+            End If
+        End Get
+        Set(ByVal value As Integer)
+            Me.PivotProperties.SetValue("SortCol", GetType(Integer), value)
+        End Set
+    End Property
+
+    Public Property UseServerFormatting() As Boolean Implements IPivotProperty.UseServerFormatting
+        Get
+            Dim mvarReturnValue As Boolean
+            Dim mvarProperty As PivotProperty
+            Dim mvarHasValue As Boolean
+
+            mvarProperty = Me.PivotProperties("UseServerFormatting")
+
+            mvarHasValue = (Not mvarProperty Is Nothing AndAlso Not mvarProperty.Value Is Nothing)
+
+            ' With no stored value this returns False. The stored value must convert to Boolean.
+            If Not mvarHasValue Then
+                UseServerFormatting = False
+            Else
+                mvarReturnValue = CBool(mvarProperty.Value)
+                UseServerFormatting = mvarReturnValue
+            End If
+        End Get
+        Set(ByVal value As Boolean)
+            Dim mvarReturnValue As String
+            Dim bolExecuteQuery As Boolean
+
+            ' Without a current query nothing is changed or saved.
+            bolExecuteQuery = Not Me.CurrentQuery Is Nothing
+
+            If Not bolExecuteQuery Then Exit Property
+
+            Me.CurrentQuery.UseServerFormatting = Not Me.CurrentQuery.UseServerFormatting
+
+            ' The setting is saved before the command is checked, so it persists even when no
+            ' query runs.
+            Me.PivotProperties.SetValue("UseServerFormatting", GetType(Boolean), value)
+
+            mvarReturnValue = mvarParserBuilder.FullCommand
+
+            bolExecuteQuery = Not String.IsNullOrEmpty(mvarReturnValue)
+
+            If bolExecuteQuery Then
+                Me.ExecuteQuery(mvarReturnValue)
+            End If
+
+        End Set
+    End Property
+
+    Public Property UserName() As String Implements IQueryHistory.UserName
+        Get
+            ' Never returns Nothing. An unset name is stored and returned as an empty string.
+            If String.IsNullOrEmpty(mvarUserName) Then mvarUserName = String.Empty
+            UserName = mvarUserName
+        End Get
+        Set(ByVal value As String)
+            mvarUserName = value
+        End Set
+    End Property
+
+    Public Property Roles() As String Implements IQueryHistory.Roles
+        Get
+            ' Never returns Nothing. Unset roles become an empty string.
+            If String.IsNullOrEmpty(mvarRoles) Then mvarRoles = String.Empty
+            Roles = mvarRoles
+        End Get
+        Set(ByVal value As String)
+            mvarRoles = value
+        End Set
+    End Property
+
+    Public ReadOnly Property IsDisplayAvailable() As Boolean
+        Get
+            IsDisplayAvailable = mvarIsDisplayAvailable
+        End Get
+    End Property
+
+    Public ReadOnly Property Selections() As ArrayList
+        Get
+            ' Created on first read, so callers never get Nothing. Later reads return the same
+            ' list.
+            If mvarSelections Is Nothing Then mvarSelections = New ArrayList
+
+            Selections = mvarSelections
+        End Get
+    End Property
+
+    Public ReadOnly Property ControlKeySelections() As ArrayList
+        Get
+            ' Created on first read and reused afterwards, so callers never get Nothing.
+            If mvarControlKeySelections Is Nothing Then mvarControlKeySelections = New ArrayList
+
+            ControlKeySelections = mvarControlKeySelections
+        End Get
+    End Property
+
+    Public ReadOnly Property CalculatedRowCols() As CalculatedRowCols Implements IQuery.CalculatedRowCols
+        Get
+            ' Created on first read and reused afterwards, so callers never get Nothing.
+            If mvarCalculatedRowCols Is Nothing Then mvarCalculatedRowCols = New CalculatedRowCols()
+
+            CalculatedRowCols = mvarCalculatedRowCols
+        End Get
+    End Property
+
+    Public ReadOnly Property FixedRowPivotRanges() As PivotRanges Implements IQuery.FixedRowPivotRanges
+        Get
+            ' Created on first read and reused afterwards, so callers never get Nothing.
+            If mvarFixedRowPivotRanges Is Nothing Then mvarFixedRowPivotRanges = New PivotRanges
+
+            Return mvarFixedRowPivotRanges
+        End Get
+    End Property
+
+    Public ReadOnly Property FixedColPivotRanges() As PivotRanges Implements IQuery.FixedColPivotRanges
+        Get
+            If mvarFixedColPivotRanges Is Nothing Then mvarFixedColPivotRanges = New PivotRanges
+            Return mvarFixedColPivotRanges
+        End Get
+    End Property
+
+#End Region
+
+
+    Public ReadOnly Property RowCount() As Integer Implements IQuery.RowCount
+        Get
+            Dim mvarReturnValue As Integer
+            Dim bol1, bol2 As Boolean
+
+            ' In Query mode the count comes from the live result. Any other mode reads StaticData.
+            ' A missing result, missing data or missing axis gives 0.
+            bol1 = Me.UsageMode = QueryUsageMode.Query
+
+            If bol1 Then
+                bol2 = Me.QueryResult Is Nothing
+                If Not bol2 Then
+                    mvarReturnValue = Me.QueryResult.RowCount
+                Else
+                    mvarReturnValue = 0
+                End If
+            Else
+                bol2 = Me.StaticData Is Nothing
+                If Not bol2 Then
+                    bol2 = Me.StaticData.Axes.Count > 0
+                    If bol2 Then
+                        ' In stored-data mode the row count leaves out one row per hierarchy on
+                        ' axis 0, e.g. 12 rows with 2 hierarchies gives 10.
+                        mvarReturnValue = Me.StaticData.Rows.Count - Me.StaticData.Axes(0).Hierarchies.Count
+                    Else
+                        mvarReturnValue = 0
+                    End If
+                Else
+                    mvarReturnValue = 0
+                End If
+            End If
+
+            Return mvarReturnValue
+        End Get
+    End Property
+
+    Public ReadOnly Property ColumnCount() As Integer Implements IQuery.ColumnCount
+        Get
+            Dim mvarReturnValue As Integer
+            Dim bol1, bol2 As Boolean
+
+            bol1 = Me.UsageMode = QueryUsageMode.Query
+
+            If bol1 Then
+                bol2 = Me.QueryResult Is Nothing
+                If Not bol2 Then
+                    mvarReturnValue = Me.QueryResult.ColumnCount
+                Else
+                    mvarReturnValue = 0
+                End If
+            Else
+                bol2 = Me.StaticData Is Nothing
+                If Not bol2 Then
+                    bol2 = Me.StaticData.Axes.Count > 1
+                    If bol2 Then
+                        ' In stored-data mode the column count leaves out one column per hierarchy
+                        ' on axis 1, e.g. 8 columns with 3 hierarchies gives 5. It needs at least
+                        ' two axes and is 0 otherwise.
+                        mvarReturnValue = Me.StaticData.Columns.Count - Me.StaticData.Axes(1).Hierarchies.Count
+                    Else
+                        mvarReturnValue = 0
+                    End If
+                Else
+                    mvarReturnValue = 0
+                End If
+            End If
+
+            Return mvarReturnValue
+
+        End Get
+
+    End Property
+
+#End Region
+
+End Class
+
+End Namespace

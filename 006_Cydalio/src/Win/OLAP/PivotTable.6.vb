@@ -1,0 +1,232 @@
+#Region "Imports"
+
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Common
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+
+Imports Cydalio.Win.Controls
+
+#End Region
+
+Namespace Win.OLAP
+    Partial Public MustInherit Class PivotTable
+        Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+#Region "Public Variables and Settings"
+
+#End Region
+
+#Region "Public Properties"
+
+        Public ReadOnly Property FixedRowCount As Integer
+            Get
+                If UsageMode = QueryUsageMode.DataCenterView Then
+                    If DataPivot Is Nothing Then
+                        Return 0
+                    End If
+                    Select Case DisplayMode
+                        Case PivotDisplayMode.Tabular
+                            Return DataPivot.ColumnLevelCount
+                        Case PivotDisplayMode.Outline
+                            Return DataPivot.GetColumnLevelCount(True)
+                        Case PivotDisplayMode.Compact
+                            ' Compact mode takes the header rows plus one row, whatever the column
+                            ' levels are.
+                            Return FixedRowHeaderCount + 1
+                        Case Else
+                            Return 0
+                    End Select
+                Else
+                    If StaticPivot Is Nothing Then
+                        Return 0
+                    End If
+                    ' Axis 0 gives the column header rows. With 2 hierarchies and
+                    ' FixedRowHeaderCount 1, this returns 3. Without axis 0 it returns 0, not the
+                    ' header count.
+                    If StaticPivot.StaticAxies.Count > 0 Then
+                        Return StaticPivot.StaticAxies(0).Hierarchies.Count + FixedRowHeaderCount
+                    Else
+                        Return 0
+                    End If
+                End If
+            End Get
+        End Property
+
+        Public ReadOnly Property FixedColCount As Integer
+            Get
+                If UsageMode = QueryUsageMode.DataCenterView Then
+                    If DataPivot Is Nothing Then
+                        Return 0
+                    End If
+                    Select Case DisplayMode
+                        Case PivotDisplayMode.Tabular
+                            Return DataPivot.RowLevelCount
+                        Case PivotDisplayMode.Outline
+                            Return DataPivot.GetRowLevelCount(True)
+                        Case PivotDisplayMode.Compact
+                            ' Compact mode places every row level beside the header columns, so
+                            ' both counts are added.
+                            Return DataPivot.RowLevelCount + FixedColumnHeaderCount
+                        Case Else
+                            ' Unknown display modes still keep the header columns, while
+                            ' FixedRowCount returns 0 for them.
+                            Return FixedColumnHeaderCount
+                    End Select
+                Else
+                    If StaticPivot Is Nothing Then
+                        Return 0
+                    End If
+                    ' Axis 1 gives the row header columns. Without it, only FixedColumnHeaderCount
+                    ' is returned, unlike FixedRowCount, which drops to 0.
+                    If StaticPivot.StaticAxies.Count > 1 Then
+                        Return StaticPivot.StaticAxies(1).Hierarchies.Count + FixedColumnHeaderCount
+                    Else
+                        Return FixedColumnHeaderCount
+                    End If
+                End If
+            End Get
+        End Property
+
+        Public WriteOnly Property ShowMode As PivotShowMode
+            Set(value As PivotShowMode)
+                ' The requested mode is prepared first. The collection is cloned and every
+                ' calculated row/column is prepared before any is applied, so no apply runs while
+                ' another one is still unprepared.
+                If CalculatedRowCols.Count > 0 Then
+                    If CalculatedRowCols.DependsOnShowMode(value) Then
+                        PrepareShowMode(value)
+                        ' Count is checked again after PrepareShowMode. If the collection is empty
+                        ' by then, nothing is applied.
+                        If CalculatedRowCols.Count > 0 Then
+                            Dim mRowCols As CalculatedRowCols = CType(CalculatedRowCols.Clone(), CalculatedRowCols)
+                            For Each mRowCol As CalculatedRowCol In mRowCols
+                                PrepareShowMode(mRowCol.ShowMode)
+                            Next
+                            For Each mRowCol As CalculatedRowCol In mRowCols
+                                ApplyShowMode(mRowCol.ShowMode)
+                            Next
+                        End If
+                    Else
+                        ApplyShowMode(value)
+                    End If
+                Else
+                    ApplyShowMode(value)
+                End If
+            End Set
+        End Property
+
+        Public Property IsBusy As Boolean
+            Get
+                Return mvarIsBusy
+            End Get
+            Set(value As Boolean)
+                mvarIsBusy = value
+                If mvarIsBusy Then
+                    Me.Cursor = Cursors.WaitCursor
+                Else
+                    Me.Cursor = Cursors.Default
+                End If
+                ' This is an exact type match, so a control derived from SmartPanel gets no busy
+                ' text.
+                If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
+                    Dim mPanel As Cydalio.Win.Controls.SmartPanel = CType(Me.Parent, Cydalio.Win.Controls.SmartPanel)
+                    If mvarIsBusy Then
+                        mPanel.BusyText = "Panel is busy"
+                    Else
+                        ' An empty string clears the panel's busy text when the busy state ends.
+                        mPanel.BusyText = ""
+                    End If
+                End If
+            End Set
+        End Property
+
+        Public ReadOnly Property MeasureCount As Integer
+            Get
+                If PivotMeasures Is Nothing Then
+                    Return 0
+                Else
+                    Return PivotMeasures.Count
+                End If
+            End Get
+        End Property
+
+        Public ReadOnly Property MeasureAxis() As PivotAxisIndex
+            Get
+                ' The measure axis comes from DataPivot in DataCenterView and from StaticPivot
+                ' otherwise. Without that pivot it is NoAxis.
+                If UsageMode = QueryUsageMode.DataCenterView Then
+                    If DataPivot Is Nothing Then
+                        Return PivotAxisIndex.NoAxis
+                    Else
+                        Return DataPivot.AxisIndex
+                    End If
+                Else
+                    If StaticPivot Is Nothing Then
+                        Return PivotAxisIndex.NoAxis
+                    Else
+                        Return StaticPivot.ValAxisIndex
+                    End If
+                End If
+            End Get
+        End Property
+
+        Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
+            Get
+                ' Cube always comes from StaticPivot, even in DataCenterView.
+                If Me.StaticPivot Is Nothing Then
+                    Return Nothing
+                Else
+                    Return Me.StaticPivot.Cube
+                End If
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The default is 0 until a derived class overrides it.
+        ''' </summary>
+        Public Overridable ReadOnly Property AxisCount As Integer
+            Get
+                Return 0
+            End Get
+        End Property
+
+        Public ReadOnly Property IsDistributionAnalysis() As Boolean
+            Get
+                Dim mMeasures As PivotMeasures = Me.PivotMeasures
+                ' A missing or empty measure list gives False. Otherwise a single distribution
+                ' measure is enough.
+                If mMeasures Is Nothing OrElse mMeasures.Count <= 0 Then Return False
+
+                For Each mMeasure As PivotMeasure In mMeasures
+                    If mMeasure.IsDistribution Then
+                        Return True
+                    End If
+                Next
+
+                Return False
+            End Get
+        End Property
+
+        Public ReadOnly Property IsSegmentationAnalysis() As Boolean
+            Get
+                Dim mMeasures As PivotMeasures = Me.PivotMeasures
+                ' A missing or empty measure list gives False. Otherwise a single segmentation
+                ' measure is enough.
+                If mMeasures Is Nothing OrElse mMeasures.Count <= 0 Then Return False
+
+                For Each mMeasure As PivotMeasure In mMeasures
+                    If mMeasure.IsSegmentation Then
+                        Return True
+                    End If
+                Next
+
+                Return False
+            End Get
+        End Property
+
+#End Region
+
+    End Class
+End Namespace

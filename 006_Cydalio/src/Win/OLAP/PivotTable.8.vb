@@ -1,0 +1,253 @@
+Namespace Win.OLAP
+Partial Public MustInherit Class PivotTable
+    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+#Region " Private Variables "
+#End Region
+
+#Region " History "
+
+    Public Sub MoveNext() Implements Cydalio.Solutions.IQueryHistory.MoveNext
+        Dim wNoNext As Boolean
+        Dim wParser As Cydalio.OlapParser.ParserBuilder
+        Dim wMdX As String
+        Dim wToExecute As Boolean
+
+        ' With fewer than two entries there is nothing to move to.
+        wNoNext = History.Count <= 1
+        If wNoNext Then Exit Sub
+        ' Cleared while a stored query is replayed. Only the early exits and the unsupported-type
+        ' branch set it back to True. After a replay, or after an exception caught below, it stays
+        ' False.
+        mvarHistoryOn = False
+        Try
+            Dim wHistory As Cydalio.Olap.Data.PivotHistory = History.Item(mvarCurrentHistoryIndex)
+
+            wNoNext = wHistory Is Nothing
+            If wNoNext Then
+                mvarHistoryOn = True
+                Exit Sub
+            End If
+
+            wNoNext = wHistory.ParserBuilder Is Nothing
+            If wNoNext Then
+                mvarHistoryOn = True
+                Exit Sub
+            End If
+
+            ' The stored entry's own Index becomes the current position, not the position it was
+            ' read from.
+            mvarCurrentHistoryIndex = wHistory.Index
+
+            Select Case True
+                ' Only an exact ParserBuilder type is replayed. Subclasses go to Case Else.
+                Case wHistory.ParserBuilder.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
+                    wToExecute = Not wHistory.OriginalDataSource Is Nothing
+                    If wToExecute Then
+                        mvarDataSource = CType(wHistory.OriginalDataSource, Cydalio.Solutions.DataSource)
+                        wToExecute = Not mvarPivotData Is Nothing
+                        If wToExecute Then
+                            mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
+                        Else
+                            ' This runs before the builder is replaced, so the new PivotData uses
+                            ' the MDX of the builder that was current before this step.
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
+                        End If
+                    End If
+                    wParser = CType(wHistory.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
+                    mvarParserBuilder = wParser.Clone(True)
+                    wMdX = mvarParserBuilder.MDXStr
+                    wToExecute = Not String.IsNullOrEmpty(wMdX)
+                    If wToExecute Then
+                        ExecuteQuery(wMdX, False)
+                    End If
+                Case Else
+                    mvarHistoryOn = True
+            End Select
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Sub MoveLast() Implements Cydalio.Solutions.IQueryHistory.MoveLast
+        Dim wNoBack As Boolean
+        Dim wParser As Cydalio.OlapParser.ParserBuilder
+        Dim wMdX As String
+        Dim wToExecute As Boolean
+
+        wNoBack = History.Count <= 1
+        If wNoBack Then Exit Sub
+        mvarHistoryOn = False
+        Try
+            ' This always goes to the newest entry, whatever the current position is.
+            Dim wHistory As Cydalio.Olap.Data.PivotHistory = History.Item(History.Count - 1)
+
+            wNoBack = wHistory Is Nothing
+            If wNoBack Then
+                mvarHistoryOn = True
+                Exit Sub
+            End If
+
+            wNoBack = wHistory.ParserBuilder Is Nothing
+            If wNoBack Then
+                mvarHistoryOn = True
+                Exit Sub
+            End If
+
+            mvarCurrentHistoryIndex = wHistory.Index
+
+            Select Case True
+                Case wHistory.ParserBuilder.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
+                    wToExecute = Not wHistory.OriginalDataSource Is Nothing
+                    If wToExecute Then
+                        mvarDataSource = CType(wHistory.OriginalDataSource, Cydalio.Solutions.DataSource)
+                        wToExecute = Not mvarPivotData Is Nothing
+                        If wToExecute Then
+                            mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
+                        Else
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
+                        End If
+                    End If
+                    wParser = CType(wHistory.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
+                    mvarParserBuilder = wParser.Clone(True)
+                    wMdX = mvarParserBuilder.MDXStr
+                    wToExecute = Not String.IsNullOrEmpty(wMdX)
+                    If wToExecute Then
+                        ExecuteQuery(wMdX, False)
+                    End If
+                Case Else
+                    mvarHistoryOn = True
+            End Select
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub UpdateHistory()
+        Dim wIndex As Int32
+        Dim wArr As ArrayList
+        Dim [wEnd] As Int32
+        Dim wProceed As Boolean
+
+        ' Skipped when there is at most one entry, so a lone entry is never removed.
+        wProceed = mvarCurrentHistoryIndex < History.Count AndAlso History.Count > 1
+        If Not wProceed Then Exit Sub
+
+        wArr = New ArrayList
+        [wEnd] = History.Count - 1
+        ' Entries from the current index to the end are removed, the current one included. With
+        ' Count 5 and index 2, items 2, 3 and 4 go and two remain. They are gathered first because
+        ' removing while indexing would shift later positions.
+        For wIndex = mvarCurrentHistoryIndex To [wEnd]
+            wArr.Add(History.Item(wIndex))
+        Next
+
+        wProceed = wArr.Count > 0
+        If Not wProceed Then Exit Sub
+
+        Try
+            For wIndex = 0 To wArr.Count - 1
+                History.Remove(CType(wArr.Item(wIndex), Cydalio.Olap.Data.PivotHistory))
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub RunHistory()
+        Try
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
+
+#Region " Menus "
+    Protected Sub PrepareDDLevelMenus()
+        Dim wDimension As Cydalio.Connectors.Olap.Dimension
+        Dim wMenuDDLevel As ToolStripMenuItem
+        Dim wImageIndex As Int32
+        Dim wServerType As Cydalio.Connectors.Olap.OlapServerType
+        Dim wProceed As Boolean
+        Dim wDimOK As Boolean
+
+        wProceed = MenuDrillDowntoLevel Is Nothing
+        If wProceed Then
+            MenuDrillDowntoLevel = New ToolStripMenuItem("Drilldown to Level")
+        End If
+        ' The menu is built once and reused. It is cleared on every call so rebuilding does not
+        ' duplicate entries, and it stays empty if any of the checks below fail.
+        MenuDrillDowntoLevel.DropDownItems.Clear()
+
+        wProceed = OlapConnection Is Nothing
+        If wProceed Then Exit Sub
+        wProceed = OlapConnection.Cube Is Nothing
+        If wProceed Then Exit Sub
+        wProceed = OlapConnection.Cube.Dimensions Is Nothing
+        If wProceed Then Exit Sub
+        wProceed = OlapConnection.Cube.Dimensions.Count <= 0
+        If wProceed Then Exit Sub
+
+        ' The checks above ran against the dimension collection as it was before this refresh.
+        OlapConnection.RefreshDimensions()
+
+        For Each wDimension In OlapConnection.Cube.Dimensions
+            wProceed = wDimension.IsMeasure
+            If wProceed Then
+                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, ImageListMisc.Images(52))
+                ' In VB, a Nothing description compares equal to "", so it gets no tooltip and
+                ' raises no error.
+                wProceed = wDimension.Description <> "" AndAlso Not wDimension.Description.Equals(wDimension.Caption)
+                If wProceed Then
+                    wMenuDDLevel.ToolTipText = wDimension.Description
+                End If
+                wMenuDDLevel.Tag = wDimension
+            Else
+                wImageIndex = 50
+                ' The first matching flag wins. A dimension that matches none keeps image 50.
+                Select Case True
+                    Case wDimension.IsStandard
+                        wImageIndex = 50
+                    Case wDimension.IsTime
+                        wImageIndex = 51
+                    Case wDimension.IsParentChild
+                        wImageIndex = 46
+                End Select
+                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, ImageListMisc.Images(wImageIndex))
+                wProceed = wDimension.Description <> "" AndAlso Not wDimension.Description.Equals(wDimension.Caption)
+                If wProceed Then
+                    wMenuDDLevel.ToolTipText = wDimension.Description
+                End If
+                wMenuDDLevel.Tag = wDimension
+                wServerType = wDimension.ParentCube.ServerType
+                If wServerType = Cydalio.Connectors.Olap.OlapServerType.SSAS Then
+                    wProceed = wDimension.Levels.Count > 0
+                    If wProceed Then
+                        AddHierarchyLevels(wMenuDDLevel)
+                    End If
+                ElseIf wServerType > Cydalio.Connectors.Olap.OlapServerType.SSAS Then
+                    wProceed = wDimension.Levels.Count > 0
+                    If wProceed Then
+                        AddLevels(wMenuDDLevel)
+                    End If
+                End If
+            End If
+
+            ' Only items that got sub-levels are added. Measure items get none here, and neither
+            ' do servers below SSAS, so those dimensions are left out.
+            wDimOK = Not wMenuDDLevel Is Nothing AndAlso wMenuDDLevel.DropDownItems.Count > 0
+            If wDimOK Then
+                MenuDrillDowntoLevel.DropDownItems.Add(wMenuDDLevel)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The base version adds nothing. A derived class must add items, or dimensions from non-SSAS
+    ''' servers never reach the menu.
+    ''' </summary>
+    Protected Overridable Sub AddLevels(ByVal ParentNode As ToolStripMenuItem)
+
+    End Sub
+#End Region
+
+End Class
+
+End Namespace

@@ -1,0 +1,233 @@
+Imports C1.Win.C1FlexGrid
+
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapParser
+Imports Cydalio.Connectors.Olap
+
+Namespace Win.OLAP
+    Partial Public MustInherit Class PivotTable
+        Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+#Region " Drag And Drop "
+
+        ''' <summary>
+        ''' Checks if the hierarchy of the dragged object is already placed on the pivot table
+        ''' </summary>
+        ''' <remarks></remarks>
+        Protected Function IsDragOverHierarchyPresent(ByVal MyDataObject As Object) As Boolean
+
+            Dim mIndex As PivotAxisIndex
+
+            Dim MyHierarchy As Hierarchy
+            Dim MySet As NamedSet
+            Dim CurrentHierarchy, MyItem As Hierarchy
+
+            ' A True result means the drop is refused: a missing object, query, cube or pivot
+            ' query is treated as if the hierarchy were already present.
+            If MyDataObject Is Nothing Then
+                Return True
+            End If
+
+            If Me.Query Is Nothing Then
+                Return True
+            End If
+
+            If Me.Query.Cube Is Nothing Then
+                Return True
+            End If
+
+            If Me.PivotQuery Is Nothing Then
+                Return True
+            End If
+
+            MyHierarchy = Nothing
+            mIndex = PivotAxisIndex.None
+
+            ' Types are matched exactly with GetType, so a subclass of a listed type matches no
+            ' case, leaves MyHierarchy Nothing and is reported as present.
+            Select Case True
+                Case MyDataObject.GetType() Is GetType(Hierarchy)
+                    MyHierarchy = DirectCast(MyDataObject, Hierarchy)
+
+                Case MyDataObject.GetType() Is GetType(Level)
+                    MyHierarchy = DirectCast(MyDataObject, Level).ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(ParserLevel)
+                    If DirectCast(MyDataObject, ParserLevel).Level Is Nothing Then
+                        Return True
+                    End If
+                    MyHierarchy = DirectCast(MyDataObject, ParserLevel).Level.ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(Member)
+                    MyHierarchy = DirectCast(MyDataObject, Member).ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(Measure)
+                    MyHierarchy = DirectCast(MyDataObject, Measure).ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(PivotFilter)
+                    MyHierarchy = DirectCast(MyDataObject, PivotFilter).Hierarchy
+
+                Case MyDataObject.GetType() Is GetType(CalculatedMember)
+                    MyHierarchy = DirectCast(MyDataObject, CalculatedMember).ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(CalculatedSet)
+                    MyHierarchy = DirectCast(MyDataObject, CalculatedSet).ParentHierarchy
+
+                Case MyDataObject.GetType() Is GetType(NamedSet)
+                    MySet = DirectCast(MyDataObject, NamedSet)
+                    ' A named set with no parent hierarchies sets nothing and so is reported as
+                    ' present.
+                    If MySet.ParentHierarchies.Count = 1 Then
+                        MyHierarchy = MySet.ParentHierarchies(0)
+                    ElseIf MySet.ParentHierarchies.Count > 1 Then
+                        ' Every parent hierarchy must come from the query's catalog, connection
+                        ' and cube; a single mismatch reports the whole set as present.
+                        For Each CurrentHierarchy In MySet.ParentHierarchies
+                            If Not String.Equals(CurrentHierarchy.ParentCatalog.Name.ToUpper(), Me.Query.Cube.ParentCatalog.Name.ToUpper()) Then
+                                Return True
+                            End If
+                            If Not String.Equals(CurrentHierarchy.ParentConnection.Name.ToUpper(), Me.Query.Cube.ParentConnection.Name.ToUpper()) Then
+                                Return True
+                            End If
+                            If Not String.Equals(CurrentHierarchy.ParentCube.Name.ToUpper(), Me.Query.Cube.Name.ToUpper()) Then
+                                Return True
+                            End If
+                        Next
+                        ' Unlike the single-hierarchy path below, a hierarchy that sits on the
+                        ' filter axis also counts as present here.
+                        For Each MyItem In MySet.ParentHierarchies
+                            mIndex = Me.PivotQuery.GetAxisIndex(MyItem)
+                            If mIndex <> PivotAxisIndex.None Then
+                                Return True
+                            End If
+                        Next
+                        Return False
+                    End If
+            End Select
+
+            If MyHierarchy Is Nothing Then
+                Return True
+            End If
+
+            ' Names are compared upper-cased, so "Sales" and "SALES" are treated as the same
+            ' catalog.
+            If Not String.Equals(MyHierarchy.ParentCatalog.Name.ToUpper(), Me.Query.Cube.ParentCatalog.Name.ToUpper()) Then
+                Return True
+            End If
+
+            If Not String.Equals(MyHierarchy.ParentConnection.Name.ToUpper(), Me.Query.Cube.ParentConnection.Name.ToUpper()) Then
+                Return True
+            End If
+
+            If Not String.Equals(MyHierarchy.ParentCube.Name.ToUpper(), Me.Query.Cube.Name.ToUpper()) Then
+                Return True
+            End If
+
+            mIndex = Me.PivotQuery.GetAxisIndex(MyHierarchy)
+
+            If mIndex = PivotAxisIndex.None Then
+                Return False
+            End If
+
+            ' A hierarchy used only as a filter may still be dropped onto the table.
+            If mIndex = PivotAxisIndex.Filter Then
+                Return False
+            End If
+
+            Return True
+
+        End Function
+
+        ''' <summary>
+        ''' Add the current object to the pivot table on the particualr axis
+        ''' </summary>
+        ''' <remarks></remarks>
+        Protected Overridable Sub DropItemOnPivotTable(ByVal MyDataObject As Object)
+
+            If (MyDataObject Is Nothing) Then
+                Return
+            End If
+
+
+        End Sub
+
+#End Region
+
+#Region " Resize Columns and Rows "
+
+        ''' <summary>
+        ''' Before Resize Negate the 
+        ''' </summary>
+        ''' <param name="sender"></param>
+        ''' <param name="e"></param>
+        ''' <remarks></remarks>
+        Private Sub PivotTable_BeforeResizeColumn(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+
+            ' Columns left of PivotFieldRowsStartColumn hold fixed headers, and cancelling keeps
+            ' their width.
+            Dim bIsFixedColumns As Boolean = e.Col < Me.PivotFieldRowsStartColumn
+
+            If bIsFixedColumns = False Then
+                Return
+            End If
+
+            e.Cancel = True
+
+        End Sub
+
+        ''' <summary>
+        ''' After Resize Columns Save the width of the columns as the default
+        ''' </summary>
+        ''' <param name="sender"></param>
+        ''' <param name="e"></param>
+        ''' <remarks></remarks>
+        Private Sub PivotTable_AfterResizeColumn(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+
+            If Not Me.SynchronizeColumnWidths Then
+                Return
+            End If
+
+            ' Columns from PivotFieldRowsStartColumn up to PivotDataStartColumn are resized one at
+            ' a time and are not synchronised.
+            If e.Col >= Me.PivotDataStartColumn Then
+                ' BeginUpdate defers repainting until every data column has the new width.
+                Me.BeginUpdate()
+                For iCol As Integer = Me.PivotDataStartColumn To Me.Cols.Count - 1
+                    ' For example, dragging column 5 to 120 sets every data column, column 5
+                    ' included, to 120.
+                    Me.Cols(iCol).Width = Me.Cols(e.Col).Width
+                Next
+                ' The width is kept as the default for data columns.
+                Me.DefaultDataColumnWidth = Me.Cols(e.Col).Width
+                Me.EndUpdate()
+            End If
+
+        End Sub
+
+
+        ''' <summary>
+        ''' Before Resize Negate the 
+        ''' </summary>
+        ''' <param name="sender"></param>
+        ''' <param name="e"></param>
+        ''' <remarks></remarks>
+        Private Sub PivotTable_BeforeResizeRow(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+
+            Dim bIsFixedRow As Boolean
+
+            ' Rows above PivotFieldColumnsStartRow hold fixed headers, and cancelling keeps their
+            ' height.
+            bIsFixedRow = e.Row < Me.PivotFieldColumnsStartRow
+
+            If Not bIsFixedRow Then
+                Return
+            End If
+
+            e.Cancel = True
+
+        End Sub
+
+#End Region
+
+    End Class
+End Namespace

@@ -1,0 +1,182 @@
+Imports C1.Win.C1Command
+Imports C1.Win.C1SuperTooltip
+Imports C1.win.C1FlexGrid
+Imports C1.Win.C1Input
+
+Imports Cydalio.Data
+Imports Cydalio.Olap.Data
+
+Imports Olap = Cydalio.Olap
+Imports Data = Cydalio.Data
+Imports Controls = Cydalio.win.Controls
+
+Imports Cydalio.BIAnalysis.RankStability
+Imports Cydalio.BIAnalysis.RankStability.Constants
+Imports Cydalio.BIAnalysis.RankStability.RSFunctions
+Imports Cydalio.Solutions
+Imports Cydalio.Common
+
+Namespace Win.OLAP
+Partial Public MustInherit Class RankTrendTable
+    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+    Implements Cydalio.Olap.Data.IPivotProperty, ISparklineInfo, IQuery, Cydalio.Olap.Data.IPivotStyle, IQueryHistory, IColorSchema, Cydalio.Olap.Data.IOlapInfo, INewWindow, ILicense, ISuperToolTip, IPivotTableStyle, ILocalization
+
+
+    '------- Declare Variables & routines
+
+
+#Region " Query Implementation "
+
+#Region " History "
+
+    Public Sub MoveFirst() Implements IQueryHistory.MoveFirst
+        ' With one entry or none there is nowhere to move.
+        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        ' The flag stays False after a successful step and is set back to True on every early exit
+        ' or failure.
+        mvarHistoryOn = False
+
+        Try
+            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(0)
+            If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
+            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
+
+            mvarCurrentHistoryIndex = mvarPivotHistory.Id
+            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
+                Me.ShowChart()
+            Else
+                mvarHistoryOn = True
+            End If
+        Catch ex As Exception
+            mvarHistoryOn = True
+        End Try
+    End Sub
+
+    Public Sub MovePrevious() Implements IQueryHistory.MovePrevious
+        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        mvarHistoryOn = False
+
+        Try
+            ' Ids are one-based list positions, so the entry before Id 3 sits at list index 1,
+            ' hence minus two. At Id 1 the index is -1, the lookup throws and the catch restores
+            ' the flag.
+            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(mvarCurrentHistoryIndex - 2)
+            If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
+            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Id
+            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
+                Dim mvarHistoryRSData As RSData = CType(mvarPivotHistory.Source, RSData)
+                mvarRSData = CType(mvarHistoryRSData.Clone, RSData)
+                Me.ShowChart()
+            Else
+                mvarHistoryOn = True
+            End If
+        Catch ex As Exception
+            mvarHistoryOn = True
+        End Try
+    End Sub
+
+    Public Sub MoveNext() Implements IQueryHistory.MoveNext
+        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        mvarHistoryOn = False
+
+        Try
+            ' The next entry's list index equals the current Id: from Id 3, index 3 holds Id 4.
+            ' Past the end the lookup throws and the catch restores the flag.
+            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(mvarCurrentHistoryIndex)
+            If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
+            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Id
+            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
+                Me.ShowChart()
+            Else
+                mvarHistoryOn = True
+            End If
+        Catch ex As Exception
+            mvarHistoryOn = True
+        End Try
+    End Sub
+
+    Public Sub MoveLast() Implements IQueryHistory.MoveLast
+        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        mvarHistoryOn = False
+
+        Try
+            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(Pivots(PivotName(Me.Name)).History.List.Count - 1)
+            If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
+            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Id
+            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
+                Me.ShowChart()
+            Else
+                mvarHistoryOn = True
+            End If
+        Catch ex As Exception
+            mvarHistoryOn = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drops every saved view newer than the current position. A history of a single entry is left
+    ''' as it is.
+    ''' </summary>
+    Private Sub UpdateHistory()
+        Dim I As Integer
+        Dim mvarHistoryTouristBus As ArrayList
+
+        If mvarCurrentHistoryIndex < Pivots(PivotName(Me.Name)).History.List.Count AndAlso Pivots(PivotName(Me.Name)).History.List.Count > 1 Then
+            mvarHistoryTouristBus = New ArrayList
+            ' With five entries and current Id 3, list indices 3 and 4 (Ids 4 and 5) are
+            ' collected.
+            For I = mvarCurrentHistoryIndex To Pivots(PivotName(Me.Name)).History.List.Count - 1
+                mvarHistoryTouristBus.Add(Pivots(PivotName(Me.Name)).History.List.Item(I))
+            Next
+            If mvarHistoryTouristBus.Count > 0 Then
+                'History is Cleared
+                Try
+                    ' Items are removed by reference from a separate list, since removing by index
+                    ' while walking the live list would shift the later entries.
+                    For I = 0 To mvarHistoryTouristBus.Count - 1
+                        Pivots(PivotName(Me.Name)).History.List.Remove(mvarHistoryTouristBus.Item(I))
+                    Next
+                Catch ex As Exception
+                End Try
+            End If
+        End If
+    End Sub
+    Private Sub RunHistory()
+        Try
+            If Pivots(PivotName(Me.Name)).History.List Is Nothing Then
+                ' Without a list, recording is switched off.
+                mvarHistoryOn = False
+            Else
+                Select Case Pivots(PivotName(Me.Name)).History.Mode
+                    Case HistoryModeEnum.Vanilla
+                        ' The new entry takes the next Id, which keeps each Id equal to its list
+                        ' position plus one. MovePrevious and MoveNext rely on this.
+                        Pivots(PivotName(Me.Name)).History.List.Add(New PivotHistory(Id:=mvarCurrentHistoryIndex + 1, Source:=Me.RSData.Clone, Actor:=stCurrentUser, Sender:=Me.DataSource))
+                    Case HistoryModeEnum.Macro
+                        ' The exception is swallowed below, so Macro mode adds nothing and does
+                        ' not advance the index.
+                        Throw New Exception(cnstNotImplemented)
+                    Case Else
+                End Select
+                mvarCurrentHistoryIndex += 1
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region '------- History
+
+#End Region
+
+End Class
+End Namespace

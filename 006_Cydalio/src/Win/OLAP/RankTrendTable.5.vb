@@ -1,0 +1,192 @@
+Option Explicit On
+Option Strict On
+Imports Cydalio.Common.Adapter
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Win.Controls
+Imports Cydalio.Common
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.RankStability
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Solutions
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Ribbon
+
+Namespace Win.OLAP
+Partial Public MustInherit Class RankTrendTable
+    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+    Implements IQueryHistory, IPivotProperty, ISparklineInfo, IQuery, IPivotStyle, IColorSchema, IOlapInfo, INewWindow, ILicense, ISuperToolTip, IPivotTableStyle, ILocalization
+
+#Region " Properties "
+
+    Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
+        Get
+            If Me.Data Is Nothing Then Return Nothing
+            ' DirectCast throws if Data is set but is not a Cube.
+            Return DirectCast(Data, Cydalio.Connectors.Olap.Cube)
+        End Get
+    End Property
+
+    Public Property RSData() As RSData
+        Get
+            Return mvarRSData
+        End Get
+        Set(ByVal value As RSData)
+            ' Assigning new results does not refresh the table.
+            mvarRSData = value
+        End Set
+    End Property
+
+    Public Property IsBusy() As Boolean
+        Get
+            Return mvarIsBusy
+        End Get
+        Set(ByVal value As Boolean)
+            ' The field is stored before the cursor and status change, so the getter already
+            ' reflects the new state during them.
+            mvarIsBusy = value
+            If mvarIsBusy Then
+                Me.Cursor = Cursors.WaitCursor
+            Else
+                Me.Cursor = Cursors.Default
+            End If
+            ' The exact type check means a parent derived from SmartPanel does not match, so no
+            ' status text is set on it; the same holds for the panel ID, name and caption.
+            If Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
+                Dim sp As SmartPanel = CType(Parent, SmartPanel)
+                If mvarIsBusy Then
+                    sp.SetStatusText("Panel is busy")
+                Else
+                    ' Clearing uses an empty string, which also wipes any other status text the
+                    ' panel was showing.
+                    sp.SetStatusText("")
+                End If
+            End If
+        End Set
+    End Property
+
+    Public ReadOnly Property PanelID() As String Implements ILocalization.PanelID
+        Get
+            If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
+                Return CType(Me.Parent, SmartPanel).PanelID
+            Else
+                ' Without a SmartPanel parent, the ID is computed again on every read rather than
+                ' stored, so callers should not expect the same value each time.
+                Return CStr(Utility.GetUniqueKey(False, True))
+            End If
+        End Get
+    End Property
+    Public ReadOnly Property PanelName As String Implements ILocalization.PanelName
+        Get
+            If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
+                Return CType(Me.Parent, SmartPanel).PanelName
+            Else
+                Return "PowerPanels"
+            End If
+        End Get
+    End Property
+    Public ReadOnly Property PanelCaption As String Implements ILocalization.PanelCaption
+        Get
+            If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
+                Dim sp As SmartPanel = DirectCast(Me.Parent, SmartPanel)
+                ' Only the first insight's header is used. No insights or an empty header falls
+                ' back to the default caption.
+                If sp.Insights.Count > 0 Then
+                    If Not String.IsNullOrEmpty(sp.Insights(0).HeaderText) Then
+                        Return sp.Insights(0).HeaderText
+                    End If
+                End If
+            End If
+            Return "PowerPanels"
+
+        End Get
+    End Property
+    Public Property ShowStatistics() As Boolean Implements IPivotStyle.ShowStatistics
+        Get
+            ' A missing property or one with no value reads as False, so a switch is off until it
+            ' has been saved.
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowStatistics"), PivotProperty)
+            Dim result As Boolean
+            If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
+                result = Utility.GetBoolean(prop.Value)
+            Else
+                result = False
+            End If
+            Return result
+        End Get
+        Set(ByVal value As Boolean)
+            ' Each setter stores the value and then refreshes the whole table; setting several
+            ' switches in a row refreshes once per switch.
+            Me.PivotProperties.SetPropertyValue("ShowStatistics", GetType(Boolean), value)
+            RefreshTable()
+        End Set
+    End Property
+    Public Property ShowRankBehaviour() As Boolean Implements IPivotStyle.ShowRankBehaviour
+        Get
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankBehaviour"), PivotProperty)
+            Dim result As Boolean
+            If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
+                result = Utility.GetBoolean(prop.Value)
+            Else
+                result = False
+            End If
+            Return result
+        End Get
+        Set(ByVal value As Boolean)
+            Me.PivotProperties.SetPropertyValue("ShowRankBehaviour", GetType(Boolean), value)
+            RefreshTable()
+        End Set
+    End Property
+    Public Property ShowRankTrend() As Boolean Implements IPivotStyle.ShowRankTrend
+        Get
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankTrend"), PivotProperty)
+            Dim result As Boolean
+            If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
+                result = Utility.GetBoolean(prop.Value)
+            Else
+                result = False
+            End If
+            Return result
+        End Get
+        Set(ByVal value As Boolean)
+            Me.PivotProperties.SetPropertyValue("ShowRankTrend", GetType(Boolean), value)
+            RefreshTable()
+        End Set
+    End Property
+    Public Property ShowDataBehaviour() As Boolean Implements IPivotStyle.ShowDataBehaviour
+        Get
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataBehaviour"), PivotProperty)
+            Dim result As Boolean
+            If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
+                result = Utility.GetBoolean(prop.Value)
+            Else
+                result = False
+            End If
+            Return result
+        End Get
+        Set(ByVal value As Boolean)
+            Me.PivotProperties.SetPropertyValue("ShowDataBehaviour", GetType(Boolean), value)
+            RefreshTable()
+        End Set
+    End Property
+    Public Property ShowDataTrend() As Boolean Implements IPivotStyle.ShowDataTrend
+        Get
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataTrend"), PivotProperty)
+            Dim result As Boolean
+            If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
+                result = Utility.GetBoolean(prop.Value)
+            Else
+                result = False
+            End If
+            Return result
+        End Get
+        Set(ByVal value As Boolean)
+            Me.PivotProperties.SetPropertyValue("ShowDataTrend", GetType(Boolean), value)
+            RefreshTable()
+        End Set
+    End Property
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,131 @@
+Namespace Win.OLAP.Source
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class DialogSelectMember
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    Friend WithEvents StatusBar As C1.Win.C1Ribbon.C1StatusBar
+    Friend WithEvents ButtonHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ButtonOK As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ButtonCancel As C1.Win.C1Ribbon.RibbonButton
+    Public WithEvents ImageList16 As System.Windows.Forms.ImageList
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents TSStandard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSTime As System.Windows.Forms.ToolStripMenuItem
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.StatusBar = New C1.Win.C1Ribbon.C1StatusBar()
+        Me.ButtonHelp = New C1.Win.C1Ribbon.RibbonButton()
+        Me.ButtonOK = New C1.Win.C1Ribbon.RibbonButton()
+        Me.RibbonSeparator1 = New C1.Win.C1Ribbon.RibbonSeparator()
+        Me.ButtonCancel = New C1.Win.C1Ribbon.RibbonButton()
+        Me.ImageList16 = New System.Windows.Forms.ImageList(Me.components)
+        Me.MainMenu = New System.Windows.Forms.MenuStrip()
+        Me.TSStandard = New System.Windows.Forms.ToolStripMenuItem()
+        Me.TSTime = New System.Windows.Forms.ToolStripMenuItem()
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.MainMenu.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'StatusBar
+        '
+        Me.StatusBar.LeftPaneItems.Add(Me.ButtonHelp)
+        Me.StatusBar.Location = New System.Drawing.Point(0, 346)
+        Me.StatusBar.Name = "StatusBar"
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonOK)
+        Me.StatusBar.RightPaneItems.Add(Me.RibbonSeparator1)
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonCancel)
+        Me.StatusBar.Size = New System.Drawing.Size(492, 23)
+        Me.StatusBar.Text = "StatusStrip1"
+        '
+        'ButtonHelp
+        '
+        Me.ButtonHelp.Name = "ButtonHelp"
+        Me.ButtonHelp.Text = "Help"
+        '
+        'ButtonOK
+        '
+        Me.ButtonOK.Enabled = False
+        Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.Text = "Accept"
+        '
+        'RibbonSeparator1
+        '
+        Me.RibbonSeparator1.Name = "RibbonSeparator1"
+        '
+        'ButtonCancel
+        '
+        Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.Text = "Cancel"
+        '
+        'ImageList16
+        '
+        Me.ImageList16.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
+        Me.ImageList16.ImageSize = New System.Drawing.Size(16, 16)
+        Me.ImageList16.TransparentColor = System.Drawing.Color.Transparent
+        '
+        'MainMenu
+        '
+        Me.MainMenu.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TSStandard, Me.TSTime})
+        Me.MainMenu.Location = New System.Drawing.Point(0, 0)
+        Me.MainMenu.Name = "MainMenu"
+        Me.MainMenu.Size = New System.Drawing.Size(492, 24)
+        Me.MainMenu.TabIndex = 17
+        Me.MainMenu.Text = "MenuStrip1"
+        '
+        'TSStandard
+        '
+        Me.TSStandard.Name = "TSStandard"
+        Me.TSStandard.Size = New System.Drawing.Size(119, 20)
+        Me.TSStandard.Text = "Standard Dimensions"
+        '
+        'TSTime
+        '
+        Me.TSTime.Name = "TSTime"
+        Me.TSTime.Size = New System.Drawing.Size(97, 20)
+        Me.TSTime.Text = "Time Dimensions"
+        '
+        'DialogSelectMember
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(492, 369)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.MainMenu)
+        Me.Controls.Add(Me.StatusBar)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.MainMenuStrip = Me.MainMenu
+        Me.Name = "DialogSelectMember"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Select Member"
+        Me.VisualStyleHolder = C1.Win.C1Ribbon.VisualStyle.Office2010Silver
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.MainMenu.ResumeLayout(False)
+        Me.MainMenu.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+End Class
+End Namespace

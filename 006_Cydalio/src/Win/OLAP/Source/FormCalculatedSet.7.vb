@@ -1,0 +1,361 @@
+Option Strict Off
+Option Explicit On
+
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Objects
+Imports Cydalio.Common.Functions.Utilities
+Imports Cydalio.Connectors.Olap
+
+Namespace Win.OLAP.Source
+Partial Public Class FormCalculatedSet
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Common.IColorSchema
+    Implements Cydalio.Common.ISuperToolTip
+
+
+    ' A - Variables --------------------------------------------------------------
+
+    Public WriteOnly Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+        Set(ByVal MyValue As Common.Constants.ColorSchemaEnum)
+            ' Values not listed here leave the visual style and panel colour unchanged.
+            Select Case MyValue
+                Case ColorSchemaEnum.VisualStyleBlue2005
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
+                    Me.PanelMain.BackColor = ColorBlue2005
+                Case ColorSchemaEnum.VisualStyleSilver2005
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Silver
+                    Me.PanelMain.BackColor = ColorSilver2005
+                Case ColorSchemaEnum.VisualStyleBlack2005
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Black
+                    Me.PanelMain.BackColor = ColorBlack2005
+                Case ColorSchemaEnum.VisualStyleBlue2010
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+                    Me.PanelMain.BackColor = ColorBlue2010
+                Case ColorSchemaEnum.VisualStyleSilver2010
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Silver
+                    Me.PanelMain.BackColor = ColorSilver2010
+                Case ColorSchemaEnum.VisualStyleBlack2010
+                    Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Black
+                    Me.PanelMain.BackColor = ColorBlack2010
+            End Select
+        End Set
+    End Property
+
+
+    ''' <summary>
+    ''' Checks the formula and the name, and copies them into the calculated set. On the first
+    ''' failed check it shows a message and returns False, leaving the set untouched. Unlike the OK
+    ''' handler, it does not copy the description.
+    ''' </summary>
+    Private Function PrepareCalculatedSet() As Boolean
+
+        '	Make sure the formula member is valid:
+        '	--------------------------------------
+
+        If String.IsNullOrEmpty(Trim(Me.TextBoxCalculatedSet.Text)) Then
+
+            MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Return False
+
+        End If
+
+        If String.IsNullOrEmpty(Trim(Me.InputName.Text)) Then
+
+            MessageBox.Show("Enter a valid name for the calculated member.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Return False
+
+        End If
+
+        If Not Me.ValidateCalculatedSetName() Then
+
+            MessageBox.Show("Calculated Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Return False
+
+        End If
+
+        ' An existing set is reused and its fields overwritten. A new one is built on the
+        ' hierarchy only when none is held yet.
+        If (mvarCalculatedSet Is Nothing) Then
+
+            mvarCalculatedSet = New Cydalio.Connectors.Olap.CalculatedSet(Me.Hierarchy)
+
+        End If
+
+        ' Only the formula is stored trimmed. Name and Caption keep the text exactly as typed.
+        mvarCalculatedSet.Formula = Trim(Me.TextBoxCalculatedSet.Text)
+
+        mvarCalculatedSet.Name = Me.InputName.Text
+
+        mvarCalculatedSet.Caption = Me.InputName.Text
+
+        ' The unique name is the entered name in brackets, so "Top Sellers" becomes "[Top
+        ' Sellers]". The name is not trimmed, so any surrounding spaces end up inside the
+        ' brackets.
+        mvarCalculatedSet.UniqueName = "[" & mvarCalculatedSet.Name & "]"
+
+        Return True
+
+    End Function
+
+    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        mvarDialogOk = False
+
+        Me.Hide()
+
+    End Sub
+
+    Private Sub MenuFileGenerate_Click(ByVal MySender As Object, ByVal e As EventArgs)
+
+        Dim mvarFormulaExpression As String
+        Dim mvarFormulaParser As Cydalio.OlapParser.ParserObjects
+        Dim mvarFilterMembers As DialogSelectFilterMembers
+
+        ' Generating needs a hierarchy with at least one member. Otherwise it returns without
+        ' showing anything.
+        If (mvarHierarchy Is Nothing) Then
+
+            Exit Sub
+
+        End If
+
+        If (mvarHierarchy.Members Is Nothing) Then
+
+            Exit Sub
+
+        End If
+
+        If (mvarHierarchy.Members.Count <= 0) Then
+
+            Exit Sub
+
+        End If
+
+        mvarFormulaParser = New Cydalio.OlapParser.ParserObjects()
+
+        mvarFormulaExpression = String.Empty
+
+        '	Create a New Dialog:
+        '	--------------------
+
+        mvarFilterMembers = New DialogSelectFilterMembers(mvarHierarchy, Me.MemberType, True)
+
+        Try
+
+            '	Process the Dialog:
+            '	-------------------
+
+            With mvarFilterMembers
+
+                .ImageList = Me.ImageList16
+
+                .MultiSelect = True
+
+                .ShowDialog(Me)
+
+                If .DialogOk Then
+
+                    ' Results are taken only when the user confirmed. On cancel the parser stays
+                    ' the empty one created above, so nothing is inserted.
+                    mvarFormulaParser = .FormulaParser
+
+                    mvarFormulaExpression = .FormulaExpression
+
+                End If
+
+            End With
+
+        Finally
+
+            ' Disposed in Finally so the selection dialog is released even if showing it or
+            ' reading its results throws.
+            If (Not mvarFilterMembers Is Nothing) Then
+
+                mvarFilterMembers.Dispose()
+
+            End If
+
+        End Try
+
+        '	Insert the Selected Members into the Formula:
+        '	---------------------------------------------
+
+        If (mvarFormulaParser IsNot Nothing) AndAlso (mvarFormulaParser.Count > 0) AndAlso Not String.IsNullOrEmpty(mvarFormulaExpression) Then
+
+            ' Reached only with at least one parsed member and a non-empty expression.
+            mvarFormulaExpression = FormatExpression(mvarFormulaExpression)
+
+            ' Inserts at the caret and keeps the existing formula text.
+            Me.TextBoxCalculatedSet.ActiveTextAreaControl.TextArea.InsertString(mvarFormulaExpression)
+
+        End If
+
+    End Sub
+
+    Private Sub MenuFileSave_Click(ByVal MySender As Object, ByVal e As EventArgs)
+
+        Dim mvarErr As Boolean
+
+        mvarErr = (mvarHierarchy Is Nothing)
+
+        If (mvarErr = True) Then
+
+            Exit Sub
+
+        End If
+
+        mvarErr = Not Me.PrepareCalculatedSet()
+
+        If (mvarErr = True) Then
+
+            Exit Sub
+
+        End If
+
+        mvarErr = (mvarCalculatedSet Is Nothing)
+
+        If (mvarErr = True) Then
+
+            Exit Sub
+
+        End If
+
+        ' Saving does not close the dialog or change the confirmed flag.
+        mvarHierarchy.SaveCalculatedSet(mvarCalculatedSet)
+
+    End Sub
+
+    Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        If String.IsNullOrEmpty(Trim(Me.TextBoxCalculatedSet.Text)) Then
+
+            MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Exit Sub
+
+        End If
+
+        If String.IsNullOrEmpty(Trim(Me.InputName.Text)) Then
+
+            MessageBox.Show("Enter a valid name for the calculated member.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Exit Sub
+
+        End If
+
+        If (Not Me.ValidateCalculatedSet()) Then
+
+            MessageBox.Show("Calculated Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+            Exit Sub
+
+        End If
+
+        If (mvarCalculatedSet Is Nothing) Then
+
+            mvarCalculatedSet = New Cydalio.Connectors.Olap.CalculatedSet(Me.Hierarchy)
+
+        End If
+
+        mvarCalculatedSet.Formula = Trim(Me.TextBoxCalculatedSet.Text)
+
+        mvarCalculatedSet.Name = Me.InputName.Text
+
+        mvarCalculatedSet.Caption = Me.InputName.Text
+
+        mvarCalculatedSet.UniqueName = "[" & mvarCalculatedSet.Name & "]"
+
+        mvarCalculatedSet.Description = Me.InputDescription.Text
+
+        ' This is the only place the dialog is marked as confirmed, after every check has passed.
+        ' Hiding rather than closing keeps the set available to the caller.
+        mvarDialogOk = True
+
+        Me.Hide()
+
+    End Sub
+
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+
+        Dim mvarKey As Keys
+        Dim mvarEnter As Boolean
+        Dim mvarEscape As Boolean
+
+        mvarKey = e.KeyCode
+
+        mvarEnter = (mvarKey = Keys.Enter)
+
+        If mvarEnter Then
+
+            ' Enter does nothing while OK is disabled, so the keyboard cannot bypass that state.
+            If Not Me.ButtonOk.Enabled Then
+
+                Exit Sub
+
+            End If
+
+            Me.OnButtonOkClick(Nothing, EventArgs.Empty)
+
+        Else
+
+            mvarEscape = (mvarKey = Keys.Escape)
+
+            If mvarEscape Then
+
+                Me.OnButtonCancelClick(Nothing, EventArgs.Empty)
+
+            Else
+
+                ' F1 goes to the help handler.
+                mvarEscape = (mvarKey = Keys.F1)
+
+                If mvarEscape Then
+
+                    Me.OnButtonHelpClick(Nothing, EventArgs.Empty)
+
+                End If
+
+            End If
+
+        End If
+
+    End Sub
+
+    Friend Sub SetPanelStatus(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True)
+
+        Me.ToolStripStatusLabelTitle.Text = MyText
+
+        ' The bar shows 50 only when text is given and the progress flag is set. It shows 0
+        ' otherwise.
+        If MySetProgressBar Then
+
+            If Me.ToolStripStatusLabelTitle.Text = "" Then
+
+                Me.StatusProgressBar.Value = 0
+
+            Else
+
+                Me.StatusProgressBar.Value = 50
+
+            End If
+
+        Else
+
+            Me.StatusProgressBar.Value = 0
+
+        End If
+
+        ' Repaints at once so the message shows even before control returns to the message loop.
+        Me.StatusStripMain.Refresh()
+
+    End Sub
+
+End Class
+End Namespace

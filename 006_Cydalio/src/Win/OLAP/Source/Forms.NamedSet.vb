@@ -1,0 +1,207 @@
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Constants.Olap
+
+Namespace Win.OLAP.Source
+
+    Partial Public Class FormNamedSet
+        Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+        Implements Cydalio.Common.IColorSchema
+        Implements Cydalio.Common.ISuperToolTip
+
+        ''' <summary>
+        ''' Creates a new named set directly on a cube. No group is known, so mvarNamedSetGroup and
+        ''' the group box stay empty.
+        ''' </summary>
+        Public Sub New(ByVal MyCaller As Object, _
+                       ByVal MyCube As Cydalio.Connectors.Olap.Cube, _
+                       ByVal MyImageList16 As System.Windows.Forms.ImageList, _
+                       ByVal MyColorSchema As Cydalio.Common.Constants.ColorSchemaEnum, _
+                       ByRef MyISuperToolTip As Cydalio.Common.ISuperToolTip)
+
+            ' This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
+            Call LoadLanguage()
+            mvarHiearchies = Nothing
+            Call ApplySkin()
+            ' A failure while setting these captions is ignored, and the designer text stays in
+            ' place.
+            Try
+                Me.MenuGroup.Text = Captions.MenuGroup
+                Me.RibbonGroupButtons.Text = Captions.Buttons
+                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
+            Catch ex As Exception
+            End Try
+
+            mvarCaller = MyCaller
+            mvarNamedSet = Nothing
+            mvarNamedSetGroup = Nothing
+            mvarCube = MyCube
+            ImageList16 = MyImageList16
+            ' DialogOk stays False unless the dialog is confirmed, so closing it any other way
+            ' reads as a cancel.
+            mvarDialogOk = False
+            Me.txtName.Text = ""
+            Me.txtGroup.Text = ""
+            Me.AllowDrop = True
+
+            'Set iColorSchema Items
+            Call ApplyColorSchema(Me, MyColorSchema)
+
+            mvarISuperToolTip = MyISuperToolTip
+            Me.txtName.Focus()
+
+            ' Drop events go to the control under the pointer, so the editor's text area needs
+            ' AllowDrop itself; the form-level setting does not cover it.
+            Me.MdxEditor.Editor.TextArea.AllowDrop = True
+            AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
+            AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
+            ' Every constructor opens the dialog on the first docking tab.
+            Me.DockingTab.SelectedIndex = 0
+        End Sub
+
+        ''' <summary>
+        ''' Edits an existing named set. The cube, name and group are all read from the set, so it
+        ''' must not be Nothing.
+        ''' </summary>
+        Public Sub New(ByVal MyCaller As Object, _
+                      ByVal MyNamedSet As Cydalio.Connectors.Olap.NamedSet, _
+                      ByVal MyImageList16 As System.Windows.Forms.ImageList, _
+                      ByVal myColorSchema As Cydalio.Common.Constants.ColorSchemaEnum, _
+                      ByRef MyISuperToolTip As Cydalio.Common.ISuperToolTip)
+
+            ' This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
+            Call LoadLanguage()
+            mvarHiearchies = Nothing
+            Call ApplySkin()
+            Try
+                Me.MenuGroup.Text = Captions.MenuGroup
+                Me.RibbonGroupButtons.Text = Captions.Buttons
+                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
+            Catch ex As Exception
+            End Try
+
+            mvarCaller = MyCaller
+            mvarNamedSet = MyNamedSet
+            mvarCube = CType(mvarNamedSet.MyCube, Cydalio.Connectors.Olap.Cube)
+            ImageList16 = MyImageList16
+            mvarDialogOk = False
+            Me.txtName.Text = mvarNamedSet.Name
+            ' The container must be a NamedSetGroup or this cast throws; if it is Nothing, reading
+            ' its Name on the next line fails instead.
+            mvarNamedSetGroup = CType(mvarNamedSet.Container, Cydalio.Connectors.Olap.NamedSetGroup)
+            Me.txtGroup.Text = mvarNamedSetGroup.Name
+            Me.AllowDrop = True
+
+            'Set iColorSchema Items
+            Call ApplyColorSchema(Me, myColorSchema)
+
+            mvarISuperToolTip = MyISuperToolTip
+            Me.txtName.Focus()
+
+            Me.MdxEditor.Editor.TextArea.AllowDrop = True
+            AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
+            AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
+            Me.DockingTab.SelectedIndex = 0
+        End Sub
+
+        ''' <summary>
+        ''' Creates a new set inside an existing group. The cube comes from the group, and unlike
+        ''' the cube constructor, txtName is not cleared here.
+        ''' </summary>
+        Public Sub New(ByVal MyCaller As Object, _
+                       ByVal MyNamedSetGroup As Cydalio.Connectors.Olap.NamedSetGroup, _
+                       ByVal MyImageList16 As System.Windows.Forms.ImageList, _
+                       ByVal myColorSchema As Cydalio.Common.Constants.ColorSchemaEnum, _
+                       ByRef MyISuperToolTip As Cydalio.Common.ISuperToolTip)
+
+            ' This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
+            Call LoadLanguage()
+            mvarHiearchies = Nothing
+            Call ApplySkin()
+            Try
+                Me.MenuGroup.Text = Captions.MenuGroup
+                Me.RibbonGroupButtons.Text = Captions.Buttons
+                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
+            Catch ex As Exception
+            End Try
+
+            mvarCaller = MyCaller
+            mvarNamedSetGroup = MyNamedSetGroup
+            mvarCube = CType(mvarNamedSetGroup.Cube, Cydalio.Connectors.Olap.Cube)
+            Me.txtGroup.Text = mvarNamedSetGroup.Name
+            ImageList16 = MyImageList16
+            mvarDialogOk = False
+            Me.AllowDrop = True
+
+            'Set iColorSchema Items
+            Call ApplyColorSchema(Me, myColorSchema)
+
+            mvarISuperToolTip = MyISuperToolTip
+            Me.txtName.Focus()
+
+            Me.MdxEditor.Editor.TextArea.AllowDrop = True
+            AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
+            AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
+            Me.DockingTab.SelectedIndex = 0
+        End Sub
+
+        Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
+            Get
+                Return Me.mvarCube
+            End Get
+        End Property
+
+        Public ReadOnly Property SelectedMdx() As String
+            Get
+                ' Callers never get Nothing here, because an unset value is stored and returned as
+                ' an empty string.
+                If String.IsNullOrEmpty(mvarSelectedMdx) = True Then
+                    mvarSelectedMdx = String.Empty
+                End If
+                Return mvarSelectedMdx
+            End Get
+        End Property
+
+        Public ReadOnly Property DialogOk() As Boolean
+            Get
+                Return Me.mvarDialogOk
+            End Get
+        End Property
+
+        Public ReadOnly Property DimensionSource() As CubeObjectsSource
+            Get
+                ' The tree is built lazily on first access and kept afterwards. It copies Cube and
+                ' NamedSetGroup only at creation, so it must not be read before a constructor has
+                ' set them, and later changes to them do not reach it.
+                If Me.CubeObjectDataTree Is Nothing Then
+                    Me.CubeObjectDataTree = New CubeObjectsSource
+                    Me.CubeObjectDataTree.Dock = DockStyle.Fill
+                    Me.CubeObjectDataTree.DisplayMode = DimensionDisplayMode.Dimensions
+                    Me.CubeObjectDataTree.ImageList = ImageList16
+                    Me.CubeObjectDataTree.DisplayArea = DimensionAreaEnum.OlapEditor
+                    Me.CubeObjectDataTree.Cube = Me.Cube
+                    Me.CubeObjectDataTree.NamedSetGroup = Me.NamedSetGroup
+                    Me.CubeObjectDataTree.ISuperTooltip = Me.ISuperToolTip
+                    ' Refresh comes last so that it runs with the cube, group and display settings
+                    ' already assigned.
+                    Me.CubeObjectDataTree.Refresh()
+                End If
+
+                Return CType(Me.CubeObjectDataTree, CubeObjectsSource)
+            End Get
+
+        End Property
+
+    End Class
+End Namespace

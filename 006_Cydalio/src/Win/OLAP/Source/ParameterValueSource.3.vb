@@ -1,0 +1,140 @@
+Imports Cydalio.Solutions
+
+Namespace Win.OLAP.Source
+Partial Public Class ParameterValueSource
+    Inherits System.Windows.Forms.UserControl
+
+#Region " Initialisation & Configuration "
+
+    ''' <summary>
+    ''' Empties the data source list, the query text and both field boxes, then lists only data
+    ''' sources whose Provider matches the checked option: "MSOLAP" for RBQueryOLAP, "MSSQL" for
+    ''' RBQueryMDX. With neither option checked, or no query or solution, the list stays empty.
+    ''' </summary>
+    Friend Sub InitialiseControlState(Optional ByRef MyParameter As PivotParameter = Nothing)
+
+        Dim QDS As DataSourceClient
+        Dim DS As DataSource
+        Dim DSC As DataSourceClient
+        Dim SqlDS As DataSource
+
+        ' Stays set until the list is refilled, so RBQueryMDX_CheckedChanged returns without
+        ' reloading during this pass.
+        mvarFirstPass = True
+
+        Me.CboDataSources.Items.Clear()
+        Me.MdxEditor.Text = String.Empty
+        Me.CboValueFields.Text = String.Empty
+        Me.CboLabelFields.Text = String.Empty
+
+        If RBQueryOLAP.Checked = True Then
+            If mvarQuery IsNot Nothing AndAlso mvarQuery.Solution IsNot Nothing Then
+                QDS = mvarQuery.Solution.DataSourceClient
+                If QDS IsNot Nothing AndAlso QDS.DataSources.Count > 0 Then
+                    For Each DS In QDS.DataSources
+                        If DS.Provider = "MSOLAP" Then
+                            CboDataSources.Items.Add(New ComboItem(DS, DS.Name))
+                        End If
+                    Next
+                End If
+            End If
+        ElseIf RBQueryMDX.Checked = True Then
+            If mvarQuery IsNot Nothing AndAlso mvarQuery.Solution IsNot Nothing Then
+                DSC = mvarQuery.Solution.DataSourceClient
+                If DSC IsNot Nothing AndAlso DSC.DataSources.Count > 0 Then
+                    For Each SqlDS In DSC.DataSources
+                        If SqlDS.Provider = "MSSQL" Then
+                            CboDataSources.Items.Add(New ComboItem(SqlDS, SqlDS.Name))
+                        End If
+                    Next
+                End If
+            End If
+        End If
+
+        Me.UpdateButtonStatus()
+
+        ' Cleared before the first data source is selected, so only the refill itself runs with
+        ' the flag set.
+        mvarFirstPass = False
+
+        ' An empty list is left with no selection.
+        If CboDataSources.Items.Count > 0 Then
+            CboDataSources.SelectedIndex = 0
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds List and mvarValueSource from scratch for the selected tab. Any tab index other
+    ''' than 0 or 1 leaves both empty. The event is raised on every call, even when nothing changed.
+    ''' </summary>
+    Private Sub UpdateButtonStatus()
+
+        Dim I As Integer
+        Dim MySub As PivotParameterSubstitutionItem
+        Dim tObj As Object
+        Dim ds As ComboItem
+        Dim ps As PivotParameterSubstitutionItem
+
+        List.Clear()
+        mvarValueSource.Clear()
+
+        Select Case TabMain.SelectedIndex
+            Case 0
+                ' Row 0 is the header row. Column 1 holds the value and column 2 the label, and
+                ' rows that fail IsValid are dropped.
+                For I = 1 To C1FlexSubstitutionList.Rows.Count - 1
+                    MySub = New PivotParameterSubstitutionItem
+                    MySub.Value = Trim(CStr(C1FlexSubstitutionList(I, 1)))
+                    MySub.Label = Trim(CStr(C1FlexSubstitutionList(I, 2)))
+                    If MySub.IsValid Then
+                        List.Add(MySub)
+                    End If
+                Next
+            Case 1
+                mvarValueSource.Query = MdxEditor.Text
+                If CboDataSources.Items.Count > 0 Then
+                    tObj = CboDataSources.SelectedItem
+                    ' Exact type checks, so subclasses of ComboItem or DataSource are ignored.
+                    If tObj.GetType Is GetType(ComboItem) Then
+                        ds = CType(tObj, ComboItem)
+                        If ds.Value IsNot Nothing AndAlso ds.Value.GetType Is GetType(DataSource) Then
+                            mvarValueSource.DataSource = New PivotParameterDataSource(CType(ds.Value, DataSource))
+                        End If
+                    End If
+                End If
+                ' A substitution item is set only when both field boxes have a selection.
+                If CboLabelFields.Items.Count > 0 AndAlso CboValueFields.Items.Count > 0 Then
+                    If CboLabelFields.SelectedIndex >= 0 AndAlso CboValueFields.SelectedIndex >= 0 Then
+                        ps = New PivotParameterSubstitutionItem
+                        ps.Value = CStr(CboValueFields.SelectedItem)
+                        ps.Label = CStr(CboLabelFields.SelectedItem)
+                        If ps.IsValid Then
+                            mvarValueSource.SubstitutionItem = ps
+                        End If
+                    End If
+                End If
+        End Select
+
+        RaiseEvent ButtonStatusChanged()
+
+    End Sub
+
+    Private Sub RBQueryMDX_CheckedChanged(sender As Object, e As EventArgs)
+
+        If mvarFirstPass Then
+            Exit Sub
+        End If
+
+        If RBQueryOLAP.Checked = True Then
+            InitialiseControlState()
+        ElseIf RBQueryMDX.Checked = True Then
+            InitialiseControlState()
+        End If
+
+    End Sub
+
+#End Region
+
+End Class
+End Namespace

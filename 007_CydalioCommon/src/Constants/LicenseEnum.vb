@@ -1,0 +1,17 @@
+Namespace Constants
+    '—————————————————————————————————————————————————————————————————————————————————
+    ' ENUM LicenseEnum
+    '—————————————————————————————————————————————————————————————————————————————————
+
+    Public Enum LicenseEnum
+        ''' <summary>
+        ''' Values start at 1, so 0, the default of an unassigned variable, matches no edition.
+        ''' </summary>
+        Standard = 1
+        Business = 2
+        Professional = 3
+        Enterprise = 4
+        Trial = 5
+    End Enum
+
+End Namespace

@@ -1,0 +1,13 @@
+Namespace ErrorInfo
+    '———————————————————————————————————————————————————————————————————————————————————
+    ' ENUM  ErrorLogFormatEnum
+    '———————————————————————————————————————————————————————————————————————————————————
+    Public Enum ErrorLogFormatEnum
+        ''' <summary>
+        ''' Text is 0, the value of an unassigned variable.
+        ''' </summary>
+        Text
+        XML
+        Html
+    End Enum
+End Namespace

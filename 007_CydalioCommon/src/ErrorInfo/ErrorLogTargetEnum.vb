@@ -1,0 +1,14 @@
+Namespace ErrorInfo
+    '———————————————————————————————————————————————————————————————————————————————————
+    ' ENUM  ErrorLogTargetEnum
+    '———————————————————————————————————————————————————————————————————————————————————
+    Public Enum ErrorLogTargetEnum
+        ''' <summary>
+        ''' File is 0, so an unassigned target means File.
+        ''' </summary>
+        File
+        WindowsLog
+        Database
+        Application
+    End Enum
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Math
+Partial Public Class BigInteger
+
+End Class
+End Namespace

@@ -1,0 +1,251 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports System.Windows.Forms
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region " Private Methods "
+
+    ''' <summary>
+    ''' Runs from the cell context menu; the Tag must hold the PivotCellNote that is to be
+    ''' stored.
+    ''' </summary>
+    Private Sub OnAddCellNote(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim menuItem As ToolStripMenuItem
+        Dim pivotCellNote As PivotCellNote
+        Dim CellObect As Object
+
+        If MySender Is Nothing Then Return
+        ' Exact type match: a subclass of ToolStripMenuItem is ignored here.
+        If Not MySender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+            Return
+        End If
+
+        menuItem = DirectCast(MySender, System.Windows.Forms.ToolStripMenuItem)
+
+        If menuItem.Tag Is Nothing Then Return
+        If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
+
+        ' Raised before the note is read, so handlers can fill in or replace the Tag; the Tag
+        ' is therefore checked again afterwards.
+        OnPropertyChanged(Me, PivotTableEvents.AddCellNote, menuItem.Tag)
+
+        If Not menuItem.Tag Is Nothing Then
+            If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
+            pivotCellNote = DirectCast(menuItem.Tag, PivotCellNote)
+        Else
+            Return
+        End If
+
+        ' An empty note text stores nothing, so it acts as a cancel.
+        If String.IsNullOrEmpty(pivotCellNote.NoteText) Then
+            Exit Sub
+        End If
+
+        CellObect = Me.GetCellObject(pivotCellNote.Row, pivotCellNote.Column)
+        If CellObect Is Nothing Then Return
+
+        ' The first matching case wins; a cell of any other type gets no note.
+        Select Case True
+            Case CellObect.GetType Is GetType(StaticCell)
+                ' A static cell without a static result has nowhere to keep the note.
+                If Me.StaticResult Is Nothing Then Return
+                Me.StaticResult.CellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+
+            Case CellObect.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell)
+                Me.AdomdResult.CellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+        End Select
+
+    End Sub
+
+    Private Sub OnEditCellNote(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim menuItem As ToolStripMenuItem
+        Dim pivotCellNote As PivotCellNote
+        Dim CellObect As Object
+
+        If MySender Is Nothing Then Return
+        If Not MySender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+            Return
+        End If
+
+        menuItem = DirectCast(MySender, System.Windows.Forms.ToolStripMenuItem)
+
+        If menuItem.Tag Is Nothing Then Return
+        If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
+
+        ' Raised before the note is read, as in OnAddCellNote, so the Tag is checked again
+        ' afterwards.
+        OnPropertyChanged(Me, PivotTableEvents.EditCellNote, menuItem.Tag)
+
+        If Not menuItem.Tag Is Nothing Then
+            If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
+            pivotCellNote = DirectCast(menuItem.Tag, PivotCellNote)
+        Else
+            Return
+        End If
+
+        If String.IsNullOrEmpty(pivotCellNote.NoteText) Then
+            Exit Sub
+        End If
+
+        CellObect = Me.GetCellObject(pivotCellNote.Row, pivotCellNote.Column)
+        If CellObect Is Nothing Then Return
+
+        ' Stored and refreshed the same way as in OnAddCellNote.
+        Select Case True
+            Case CellObect.GetType Is GetType(StaticCell)
+                If Me.StaticResult Is Nothing Then Return
+                Me.StaticResult.CellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+
+            Case CellObect.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell)
+                Me.AdomdResult.CellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' No event is raised here; the note in the Tag is removed directly.
+    ''' </summary>
+    Private Sub OnRemoveCellNote(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim menuItem As ToolStripMenuItem
+
+        Dim originCellObject As Object
+        Dim pivotCellNote As PivotCellNote
+        Dim existingNote As PivotCellNote
+
+        If MySender Is Nothing Then Return
+        If Not MySender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+            Return
+        End If
+
+        menuItem = DirectCast(MySender, System.Windows.Forms.ToolStripMenuItem)
+
+        If menuItem.Tag Is Nothing Then Return
+        If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
+
+        Try
+
+            pivotCellNote = DirectCast(menuItem.Tag, PivotCellNote)
+
+            ' The list is chosen by query mode, not by the type of the cell.
+            Select Case QueryUsage
+
+                Case QueryUsageMode.Online
+                    'Cell is from the Adomd data reader
+                    If ((Not Me.AdomdResult Is Nothing) AndAlso (Not Me.AdomdResult.CellNotes Is Nothing) AndAlso (Me.AdomdResult.CellNotes.Count > 0)) Then
+                        ' The cast needs CellNotes to be a List at run time; any other type
+                        ' throws and is caught below.
+                        CType(Me.AdomdResult.CellNotes, List(Of PivotCellNote)).Remove(pivotCellNote)
+                    Else
+                        ' An empty live list returns before ModifiedCellNotes is touched.
+                        Return
+                    End If
+
+                    ' Looked up by row and column, so the modified copy goes even if it is a
+                    ' different instance.
+                    existingNote = CType(Me.ModifiedCellNotes.FindNote(pivotCellNote.Row, pivotCellNote.Column), PivotCellNote)
+                    If Not existingNote Is Nothing Then
+                        CType(Me.ModifiedCellNotes, List(Of PivotCellNote)).Remove(existingNote)
+                    End If
+
+                Case QueryUsageMode.Offline
+                    If ((Not Me.StaticResult Is Nothing) AndAlso (Not Me.StaticResult.CellNotes Is Nothing) AndAlso (Me.StaticResult.CellNotes.Count > 0)) Then
+                        CType(Me.StaticResult.CellNotes, List(Of PivotCellNote)).Remove(pivotCellNote)
+                    Else
+                        Return
+                    End If
+
+                Case Else
+                    Return
+            End Select
+
+            originCellObject = Me.GetCellObject(pivotCellNote.Row, pivotCellNote.Column)
+
+            ' Only refresh a cell that still exists in the grid.
+            If Not originCellObject Is Nothing Then
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+            End If
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Appends to Members without clearing it, so calling this twice for one note repeats the
+    ''' names.
+    ''' </summary>
+    Private Sub SetCellNoteMembers(ByVal MyRow As Integer, ByVal MyColumn As Integer, ByRef MyPivotCellNote As PivotCellNote)
+
+        Dim i As Integer
+        Dim j As Integer
+        Dim VTDimensionCount As Integer
+        Dim HZDimensionCount As Integer
+        Dim newMember As Microsoft.AnalysisServices.AdomdClient.Member
+        Dim ActiveCell As PivotMeasure
+
+        Try
+
+            ActiveCell = CType(Me.GetPivotMeasure(MyRow, MyColumn), PivotMeasure)
+
+            'pivot measure value
+            If ActiveCell Is Nothing Then Return
+            ' With no measure at this cell the note gets neither a value nor members.
+            MyPivotCellNote.Value = ActiveCell.Value
+
+            HZDimensionCount = Me.ColumnDimensionCount
+            VTDimensionCount = Me.RowDimensionCount
+
+            ' With no column dimensions, row members are not collected either.
+            If HZDimensionCount <= 0 Then Return
+
+            'hz dimensions value
+            For i = 0 To HZDimensionCount - 1
+                If Not Me.GetCellObject(i, MyColumn) Is Nothing Then
+                    If Me.GetCellObject(i, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        newMember = DirectCast(Me.GetCellObject(i, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
+                        ' Measures members are skipped, so only dimension members identify the
+                        ' cell.
+                        If newMember.LevelName.Equals("[Measures].[MeasuresLevel]") Then
+                            'ignore measures member
+                        Else
+                            MyPivotCellNote.Members.Add(newMember.UniqueName)
+                        End If
+                    End If
+                End If
+            Next
+
+            If VTDimensionCount <= 0 Then Return
+
+            'vt dimensions member value
+            For j = 0 To VTDimensionCount - 1
+                If Not Me.GetCellObject(MyRow, j) Is Nothing Then
+                    If Me.GetCellObject(MyRow, j).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        newMember = DirectCast(Me.GetCellObject(MyRow, j), Microsoft.AnalysisServices.AdomdClient.Member)
+                        If newMember.LevelName.Equals("[Measures].[MeasuresLevel]") Then
+                            'ignore measures member
+                        Else
+                            MyPivotCellNote.Members.Add(newMember.UniqueName)
+                        End If
+                    End If
+                End If
+            Next
+
+        Catch ex As Exception
+
+        End Try
+
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,317 @@
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Common.Application
+Imports Cydalio.Common.Strings
+Imports Cydalio.Olap.Data
+Imports Cydalio.Olap.Language
+Imports Cydalio.Olap.Language.Common
+Imports Cydalio.Olap.Language.Html
+Imports Cydalio.Solutions
+Imports Microsoft.AnalysisServices.AdomdClient
+Imports System.Math
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region "Cell Notes"
+    ''' <summary>
+    ''' Returns the unique names of the non-measure members heading the cell, column headers first
+    ''' and then row headers. The list is empty when the cell has no measure or has a different one.
+    ''' </summary>
+    Private Function GetCellNoteMembers(ByVal MyRow As Integer, ByVal MyColumn As Integer, ByVal MyMeasureName As String) As CVStrings
+        '--------------------------------------------------------------------
+        'routine to collect the members of the selected cell of the 
+        'pivot table.
+        '--------------------------------------------------------------------
+        Dim myMember As Member
+        Dim myMeasure As PivotMeasure
+        Dim myRowMemberCount As Integer
+        Dim myColumnMemberCount As Integer
+        Dim x As Integer
+        Dim y As Integer
+        Dim myPivotMember As Cydalio.Olap.Data.PivotMember
+        Dim myDimension As Cydalio.Olap.Data.PivotMember
+        Dim cvs As CVStrings
+
+        cvs = New CVStrings()
+
+        ' Any error ends the walk and returns the names gathered so far.
+        Try
+            '--------------------------------------------------------------------
+            'get the measure on this cell to start
+            '--------------------------------------------------------------------
+            myMeasure = Cell(MyRow, MyColumn)
+            If myMeasure Is Nothing Then Return cvs
+            ' A cell whose measure differs from the requested one, ignoring case, yields an empty
+            ' list rather than members of another measure.
+            If UCase(myMeasure.Name) <> UCase(MyMeasureName) Then Return cvs
+
+            myColumnMemberCount = Me.ColumnMemberCount
+            myRowMemberCount = Me.RowMemberCount
+
+            If myColumnMemberCount > 0 Then
+                'first walk the column members above the cell
+                For y = 0 To myColumnMemberCount - 1
+                    ' The type test is exact, so only objects whose runtime type is Member itself
+                    ' match, and subclasses are skipped.
+                    If Not Me.Item(y, MyColumn) Is Nothing AndAlso _
+                       Me.Item(y, MyColumn).GetType() Is GetType(Member) Then
+                        myMember = Me.Item(y, MyColumn)
+                        ' Members of the Measures level are left out so the list holds only
+                        ' dimension coordinates.
+                        If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                            cvs.Add(myMember.UniqueName)
+                        End If
+                    ElseIf Not Me.Item(y, MyColumn) Is Nothing AndAlso _
+                       Me.Item(y, MyColumn).GetType() Is GetType(Cydalio.Olap.Data.PivotMember) Then
+                        myPivotMember = Me.Item(y, MyColumn)
+                        ' A PivotMember header contributes the member held in its AdomdMeasure,
+                        ' but only when that is a Member.
+                        If Not myPivotMember.AdomdMeasure Is Nothing AndAlso _
+                           myPivotMember.AdomdMeasure.GetType() Is GetType(Member) Then
+                            myMember = myPivotMember.AdomdMeasure
+                            If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                                cvs.Add(myMember.UniqueName)
+                            End If
+                        End If
+                    End If
+                Next
+
+                'then walk the row members beside the cell
+                If myRowMemberCount > 0 Then
+                    For x = 0 To myRowMemberCount - 1
+                        If Not Me.Item(MyRow, x) Is Nothing AndAlso _
+                           Me.Item(MyRow, x).GetType() Is GetType(Member) Then
+                            myMember = Me.Item(MyRow, x)
+                            If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                                cvs.Add(myMember.UniqueName)
+                            End If
+                        ElseIf Not Me.Item(MyRow, x) Is Nothing AndAlso _
+                           Me.Item(MyRow, x).GetType() Is GetType(Cydalio.Olap.Data.PivotMember) Then
+                            myDimension = Me.Item(MyRow, x)
+                            If Not myDimension.AdomdMeasure Is Nothing AndAlso _
+                               myDimension.AdomdMeasure.GetType() Is GetType(Member) Then
+                                myMember = myDimension.AdomdMeasure
+                                If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                                    cvs.Add(myMember.UniqueName)
+                                End If
+                            End If
+                        End If
+                    Next
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+
+        Return cvs
+    End Function
+
+    ''' <summary>
+    ''' Returns Nothing when the usage mode is neither Standard nor Static_Cell_Retrieval, when the
+    ''' cell holds no value of the expected type, when it has no measure, or on any error.
+    ''' </summary>
+    Private Function CreatePivotCellNote(ByVal MyRow As Integer, ByVal MyColumn As Integer) As PivotCellNote
+        '--------------------------------------------------------------------
+        'routine to create a cell reference of the selected cell of the 
+        'pivot table.
+        '--------------------------------------------------------------------
+        Dim myMember As Member
+        Dim myRowMemberCount As Integer
+        Dim myColumnMemberCount As Integer
+        Dim x As Integer
+        Dim y As Integer
+        Dim myPivotCellNote As PivotCellNote
+
+        If Me.UsageMode = QueryUsageMode.Standard Then
+            Try
+                Dim myAdomdCell As Microsoft.AnalysisServices.AdomdClient.Cell = Nothing
+                Dim mySv As Object = Me.Item(MyRow, MyColumn)
+                Dim myMeasure As PivotMeasure
+
+                If Not mySv Is Nothing Then
+                    If mySv.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell) Then
+                        myAdomdCell = CType(mySv, Microsoft.AnalysisServices.AdomdClient.Cell)
+                    End If
+                End If
+                ' In Standard mode the note needs the ADOMD.NET cell itself, so a header or empty
+                ' position yields no note.
+                If myAdomdCell Is Nothing Then Return Nothing
+
+                '--------------------------------------------------------------------
+                'get the measure on this cell to start
+                '--------------------------------------------------------------------
+                myMeasure = Cell(MyRow, MyColumn)
+                If myMeasure Is Nothing Then Return Nothing
+
+                myPivotCellNote = New PivotCellNote(MyRow, MyColumn, myMeasure.Name, _
+                                    myAdomdCell)
+
+                myColumnMemberCount = Me.ColumnMemberCount
+                myRowMemberCount = Me.RowMemberCount
+
+                ' Unlike GetCellNoteMembers, headers held as PivotMember are not read here, so
+                ' their members stay out of the note.
+                If myColumnMemberCount > 0 Then
+                    'first walk the column members above the cell
+                    For y = 0 To myColumnMemberCount - 1
+                        If Not Me.Item(y, MyColumn) Is Nothing Then
+                            If Me.Item(y, MyColumn).GetType() Is GetType(Member) Then
+                                myMember = Me.Item(y, MyColumn)
+                                If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                                    myPivotCellNote.Members.Add(myMember.UniqueName)
+                                End If
+                            End If
+                        End If
+                    Next
+
+                    'then walk the row members beside the cell
+                    If myRowMemberCount > 0 Then
+                        For x = 0 To myRowMemberCount - 1
+                            If Not Me.Item(MyRow, x) Is Nothing Then
+                                If Me.Item(MyRow, x).GetType() Is GetType(Member) Then
+                                    myMember = Me.Item(MyRow, x)
+                                    If myMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                                        myPivotCellNote.Members.Add(myMember.UniqueName)
+                                    End If
+                                End If
+                            End If
+                        Next
+                    End If
+                End If
+
+                Return myPivotCellNote
+
+            Catch ex As Exception
+                Return Nothing
+            End Try
+
+        ElseIf Me.UsageMode = QueryUsageMode.Static_Cell_Retrieval Then
+            Try
+                Dim myStaticCell As StaticCell = Nothing
+                Dim mySv As Object = Me.Item(MyRow, MyColumn)
+                Dim myMeasure As PivotMeasure
+
+                If Not mySv Is Nothing Then
+                    If mySv.GetType() Is GetType(StaticCell) Then
+                        myStaticCell = CType(mySv, StaticCell)
+                    End If
+                End If
+                If myStaticCell Is Nothing Then Return Nothing
+
+                myMeasure = Cell(MyRow, MyColumn)
+                If myMeasure Is Nothing Then Return Nothing
+
+                ' A static note is built without any member names.
+                Return New PivotCellNote(MyRow, MyColumn, myMeasure.Name, myStaticCell)
+
+            Catch ex As Exception
+                Return Nothing
+            End Try
+
+        Else
+            Return Nothing
+        End If
+    End Function
+#End Region
+
+#Region "Query Event Handlers"
+
+#Region "Isolate Heirarchy"
+    Private Sub OnMenuFind(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim menuItem As ToolStripMenuItem
+        Dim handled As Boolean
+
+        If MySender Is Nothing Then Return
+        ' The exact type match means a subclass of ToolStripMenuItem is ignored.
+        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
+        menuItem = MySender
+        If menuItem Is Nothing Then Return
+
+        If Not menuItem.Tag Is Nothing Then
+
+            handled = True
+
+            ' Comparing True with the type test means FindMember runs only when the tag is a
+            ' Hierarchy. Any other tag does nothing.
+            If handled = (menuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)) Then
+                FindMember(CType(menuItem.Tag, Cydalio.Connectors.Olap.Hierarchy))
+            End If
+
+        Else
+            Return
+        End If
+
+    End Sub
+
+    Private Sub IsolateHeirarchy(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim menuItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then Return
+        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
+        menuItem = MySender
+        If menuItem Is Nothing Then Return
+        If Not menuItem.Tag Is Nothing Then
+            ' Only a Hierarchy tag may start a hierarchy isolation.
+            If Not menuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then Return
+            IsolateMember(PivotTableOperations.Isolate_Heirarchy, menuItem.Tag)
+        Else
+            Return
+        End If
+
+    End Sub
+#End Region
+
+#Region "Isolate Members"
+    ''' <summary>
+    ''' This handler shares its name with the overload taking an operation and a tag. The call below
+    ''' resolves to that overload by its argument types.
+    ''' </summary>
+    Private Sub IsolateMember(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim menuItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then Return
+        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
+        menuItem = MySender
+        If menuItem Is Nothing Then Return
+        If Not menuItem.Tag Is Nothing Then
+            ' The tag is passed on without a type check, unlike the hierarchy handler.
+            IsolateMember(PivotTableOperations.Isolate_Member, menuItem.Tag)
+        Else
+            Return
+        End If
+
+    End Sub
+
+    Private Sub IsolateMembers(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim menuItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then Return
+        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
+        menuItem = MySender
+        If menuItem Is Nothing Then Return
+        If Not menuItem.Tag Is Nothing Then
+            ' The tag is passed on without a type check.
+            IsolateMember(PivotTableOperations.Isolate_Members, menuItem.Tag)
+        Else
+            Return
+        End If
+
+    End Sub
+
+    Private Sub IsolateMemberMore(ByVal sender As Object, ByVal e As EventArgs)
+        Dim item As ToolStripMenuItem
+
+        If sender Is Nothing Then Return
+        If Not sender.GetType() Is GetType(ToolStripMenuItem) Then Return
+        item = CType(sender, ToolStripMenuItem)
+        If item Is Nothing Then Return
+        If Not item.Tag Is Nothing Then
+            ' The tag is passed on without a type check.
+            IsolateMember(PivotTableOperations.Isolate_Member_More, item.Tag)
+        Else
+            Return
+        End If
+    End Sub
+#End Region
+#End Region
+
+End Class

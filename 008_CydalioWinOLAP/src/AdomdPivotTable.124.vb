@@ -1,0 +1,199 @@
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Common.Math.Statistics
+Imports Cydalio.Olap
+Imports Cydalio.Olap.Data
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' Click handler for the snapshot-format menu. The menu item's Tag must be exactly a
+    ''' StaticMember from the Measures dimension.
+    ''' </summary>
+    Private Sub CalculateSnapShotMeasure(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim menuItem As ToolStripMenuItem
+        Dim tmpMeasure As StaticMember
+        Dim tmpNames As String
+        'MySender is the menu item that holds the measure
+
+        If MySender Is Nothing Then Exit Sub
+        ' An exact type match is required, so subclasses are rejected here and at the Tag check.
+        If MySender.GetType IsNot GetType(ToolStripMenuItem) Then Exit Sub
+        menuItem = CType(MySender, ToolStripMenuItem)
+        If menuItem.Tag Is Nothing Then Exit Sub
+        If menuItem.Tag.GetType IsNot GetType(StaticMember) Then Exit Sub
+        tmpMeasure = CType(menuItem.Tag, StaticMember)
+        If Not tmpMeasure.UN.StartsWith("[Measures]") Then Exit Sub
+
+        tmpNames = menuItem.Text
+
+        'Handle SnapShot display format
+        Select Case tmpNames
+            ' Captions must match these strings exactly. Any other text keeps the current mode,
+            ' but values are still recomputed and redrawn.
+            Case "Default (Updated Over Current)"
+                mvarSnapshotDisplay = SnapshotDisplayMode.None
+            Case "Difference (Current - Updated)"
+                mvarSnapshotDisplay = SnapshotDisplayMode.DiffInValue
+            Case "Difference In % (Current - Updated)/Current"
+                mvarSnapshotDisplay = SnapshotDisplayMode.DiffInPercent
+            Case "Ratio (Current/Updated)"
+                mvarSnapshotDisplay = SnapshotDisplayMode.CurrentRatio
+            Case "Markup (Current - Updated)/Updated"
+                mvarSnapshotDisplay = SnapshotDisplayMode.MarkupIn
+        End Select
+        ' Snapshot values are recomputed for the new mode before the grid is redrawn.
+        UpdateSnapshotValues()
+        RefreshGrid()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the context menu for the cell under the mouse. Only StaticCell objects get items, so
+    ''' header members show no menu.
+    ''' </summary>
+    Protected Overrides Sub OnGridRightMouseUpSnapShot(ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim col, row As Integer
+        Dim tmpObject As Object
+        Dim menuItemChangeCell As ToolStripMenuItem
+        Dim CellNote As PivotCellNote
+        Dim menuItemEditCellNote, menuItemRemoveCellNote, menuItemAddCellNote As ToolStripMenuItem
+
+        If IsUpdating Then Return
+        If Page Is Nothing Then Return
+        If MouseRow < 0 Then Exit Sub
+        If MouseCol < 0 Then Exit Sub
+        row = MouseRow
+        col = MouseCol
+        If row < 0 Then Exit Sub
+        If col < 0 Then Exit Sub
+
+        ' Old items are cleared first, so an empty or header cell never shows a stale menu.
+        PopupMenu.Items.Clear()
+        tmpObject = GetCellObject(row, col)
+        If tmpObject Is Nothing Then Exit Sub
+
+        Select Case True
+            Case tmpObject.GetType Is GetType(StaticMember)
+
+            Case tmpObject.GetType Is GetType(StaticCell)
+                CellNote = Nothing
+                If HasCellNote(row, col) Then
+                    CellNote = CType(Page.CellNotes.Item(row, col), PivotCellNote)
+                    If CellNote IsNot Nothing Then
+                        SetCellNoteMembers(row, col, CellNote)
+                        menuItemEditCellNote = New ToolStripMenuItem("Edit Cell note...")
+                        menuItemRemoveCellNote = New ToolStripMenuItem("Remove Cell note...")
+                        menuItemEditCellNote.Tag = CellNote
+                        menuItemRemoveCellNote.Tag = CellNote
+                        AddHandler menuItemEditCellNote.Click, AddressOf Me.OnEditCellNote
+                        AddHandler menuItemRemoveCellNote.Click, AddressOf Me.OnRemoveCellNote
+                        menuItemEditCellNote.Image = MenuImages.Images(29)
+                        menuItemRemoveCellNote.Image = MenuImages.Images(7)
+                        PopupMenu.Items.Add(menuItemEditCellNote)
+                        PopupMenu.Items.Add(menuItemRemoveCellNote)
+                    End If
+                Else
+                    menuItemAddCellNote = New ToolStripMenuItem("Add Cell note...")
+                    ' The Add item appears only if a new note can be created for this cell.
+                    CellNote = CType(CreateCellNote(row, col), PivotCellNote)
+                    If CellNote IsNot Nothing Then
+                        menuItemAddCellNote.Tag = CellNote
+                        AddHandler menuItemAddCellNote.Click, AddressOf Me.OnAddCellNote
+                        menuItemAddCellNote.Image = MenuImages.Images(29)
+                        PopupMenu.Items.Add(menuItemAddCellNote)
+                    End If
+                End If
+
+                menuItemChangeCell = New ToolStripMenuItem("Change cell value...")
+                ' The cell's grid position is stored so the edit handler knows which cell to
+                ' change.
+                CType(tmpObject, StaticCell).MR = row
+                CType(tmpObject, StaticCell).MC = col
+                menuItemChangeCell.Tag = tmpObject
+                AddHandler menuItemChangeCell.Click, AddressOf Me.OnEditStaticCell
+                PopupMenu.Items.Add(menuItemChangeCell)
+        End Select
+
+        If PopupMenu.Items.Count > 0 Then
+            PopupMenu.Show(PointToScreen(New Point(e.X, e.Y)))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Only multi-cell selections whose top-left corner lies in the data area produce statistics. A
+    ''' single cell passes the CellRange itself to the host.
+    ''' </summary>
+    Protected Overrides Sub OnGridLeftMouseUpSnapShot(ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim lRange As CellRange
+        Dim l2array As Array
+        Dim lowerBounds As Integer()
+        Dim colIndex, colCount As Integer
+        Dim descStatistics As DescriptiveStatistics
+        Dim lengths As Integer()
+        Dim rowIndex, rowCount, row, col As Integer
+        Dim vObject As Object
+        Dim selRange As PivotRange
+
+        If IsUpdating Then Exit Sub
+        lRange = SelectedRange
+        If Not lRange.IsValid Then Exit Sub
+        If lRange.IsSingleCell Then
+            OnPropertyChanged(Me, PivotTableEvents.UI_SetSelRange, CObj(lRange))
+            Exit Sub
+        End If
+
+        If lRange.TopRow >= RowStartIndex AndAlso lRange.LeftCol >= ColumnStartIndex Then
+            rowCount = lRange.r2 - lRange.r1 + 1
+            colCount = lRange.c2 - lRange.c1 + 1
+            lengths = New Integer() {rowCount, colCount}
+            lowerBounds = New Integer() {1, 1}
+            rowIndex = 0
+            colIndex = 0
+            ' The array is 1-based in both dimensions. A 2x3 selection gives indices (1..2, 1..3)
+            ' and Length 6.
+            l2array = Array.CreateInstance(GetType(Double), lengths, lowerBounds)
+            descStatistics = New DescriptiveStatistics
+
+            For row = lRange.r1 To lRange.r2
+                rowIndex += 1
+                colIndex = 0
+                For col = lRange.c1 To lRange.c2
+                    vObject = GetCellValue(row, col)
+                    ' Cells with no value take no slot, so later values in the row move left and
+                    ' the unused slots at the row's end stay 0.
+                    If vObject IsNot Nothing Then
+                        colIndex += 1
+                        ' Non-numeric values stay 0.
+                        l2array.SetValue(0, rowIndex, colIndex)
+                        If IsNumeric(vObject) Then
+                            ' Very low values, below -1.0E+308, become 0. Very high ones are
+                            ' capped at 1.0E+308.
+                            If CDbl(vObject) < -1.0E+308 Then
+                                l2array.SetValue(0, rowIndex, colIndex)
+                            ElseIf CDbl(vObject) > 1.0E+308 Then
+                                l2array.SetValue(1.0E+308, rowIndex, colIndex)
+                            Else
+                                l2array.SetValue(CDbl(vObject), rowIndex, colIndex)
+                            End If
+                        End If
+                    End If
+                Next col
+            Next row
+
+            If l2array IsNot Nothing AndAlso l2array.Length > 0 Then
+                ' Above 3 slots the host gets DescriptiveStatistics, so a 2x2 selection (4) does.
+                ' Smaller ranges, such as 1x3 (3), get the raw array.
+                If l2array.Length > 3 Then
+                    descStatistics.SetData(l2array, False)
+                End If
+                selRange = New PivotRange(lRange.TopRow, lRange.BottomRow, lRange.LeftCol, lRange.RightCol)
+                If l2array.Length > 3 Then
+                    selRange.Data = descStatistics
+                Else
+                    selRange.Data = l2array
+                End If
+                OnPropertyChanged(Me, PivotTableEvents.UI_SetSelRange, CObj(selRange))
+            End If
+        End If
+    End Sub
+End Class

@@ -1,0 +1,274 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports System.Xml
+
+
+Partial Public Class AdomdPivotTable
+    Inherits Cydalio.Win.OLAP.PivotTable
+
+#Region "Subs"
+    ''' <summary>
+    ''' Returns without action unless the sender's exact type is ToolStripMenuItem and its Tag's
+    ''' exact type is StaticCell, so subclasses of either are ignored.
+    ''' </summary>
+    Private Sub OnEditStaticCell(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        'Only dealing with ToolStripMenuItem
+        If MySender.GetType Is GetType(ToolStripMenuItem) = False Then
+            Exit Sub
+        End If
+
+        Dim mySCell As StaticCell
+        Dim myMenuItem As ToolStripMenuItem = CType(MySender, ToolStripMenuItem)
+
+        If myMenuItem.Tag Is Nothing Then
+            Exit Sub
+        End If
+
+        If myMenuItem.Tag.GetType Is GetType(StaticCell) = False Then
+            Exit Sub
+        End If
+
+        mySCell = CType(myMenuItem.Tag, StaticCell)
+        Dim myPM As PivotMeasure = Me.GetStaticPivotMeasure(mySCell)
+        Dim myForm As New FormSnapShotCell(mySCell, myPM)
+
+        Try
+            myForm.ShowDialog(Me)
+
+            ' This loop runs at most once; each Exit While acts as a break, so nothing is written
+            ' back when the dialog reports no change.
+            While True
+                If myForm.IsChanged = False Then
+                    Exit While
+                End If
+
+                ' The grid cell at (MR, MC) always gets the formatted value, even when CV is not
+                ' numeric.
+                Me.SetCellValue(mySCell.MR, mySCell.MC, MyBase.GetMemberFormattedValue(myPM, CStr(mySCell.CV)))
+
+                'Validate the data type 
+                If IsNumeric(mySCell.CV) Then
+                    ' FCV is refreshed only for numeric values, so a non-numeric CV keeps its
+                    ' previous FCV.
+                    mySCell.FCV = CStr(MyBase.GetMemberFormattedValue(myPM, CStr(mySCell.CV)))
+                End If
+
+                Exit While
+            End While
+
+        Finally
+            ' The form is disposed even if ShowDialog throws.
+            If Not myForm Is Nothing Then
+                myForm.Dispose()
+            End If
+        End Try
+
+    End Sub
+
+    Private Function ParseQueryAsSnapShot(ByVal MyPivotQuery As PivotQuery) As Boolean
+        Dim myRtrBol As Boolean = False
+        Dim myRowsXML As XmlNode
+        Dim myPivotStyle As PivotStyle
+        Dim myPivotProperty As PivotProperty
+        Dim myPivotMeasure As PivotMeasure
+        Dim myPivotCellNote As PivotCellNote
+
+        Me.OnPropertyChanged(Me, PivotTableEvents.OnBusy, Nothing)
+
+        Try
+            myRowsXML = MyPivotQuery.GetRowsAsXMLNode
+            ' These exits return False before a new SmartTable is created, so the current table is
+            ' left as it was.
+            If myRowsXML Is Nothing Then
+                ParseQueryAsSnapShot = False
+                Exit Function
+
+            ElseIf myRowsXML.ChildNodes Is Nothing Then
+                ParseQueryAsSnapShot = False
+                Exit Function
+
+            ElseIf myRowsXML.ChildNodes.Count = 0 Then
+                ParseQueryAsSnapShot = False
+                Exit Function
+
+            End If
+
+            Me.mvarSmartTable = New Cydalio.Olap.Data.SmartTable
+
+            'Adding Properties
+            '==================================================================================
+            Me.ParseQueryAsSnapShot_AddPivotProperties(MyPivotQuery)      'Adding all the row attributes 
+            ' These calls run before the copies below, which read the PivotStyles,
+            ' PivotProperties, PivotMeasures and PivotCellNotes collections.
+            Me.ParseQueryAsSnapShot_AddStyles(MyPivotQuery)               'Adding all the styles 
+            Me.ParseQueryAsSnapShot_AddMeasures(MyPivotQuery)             'Adding all the Measure objects 
+            Me.ParseQueryAsSnapShot_AddCells(MyPivotQuery)                'Adding all the cells
+            '==================================================================================
+
+            If Me.PivotStyles.Count > 0 Then
+                For Each myPivotStyle In Me.PivotStyles
+                    ' Styles and properties are appended to the new table, while measures replace
+                    ' whatever Measures held.
+                    Me.mvarSmartTable.Styles.Add(myPivotStyle.Style)
+                Next
+            End If
+
+            If Me.PivotProperties.Count > 0 Then
+                For Each myPivotProperty In Me.PivotProperties
+                    Me.mvarSmartTable.Properties.Add(myPivotProperty.Property)
+                Next
+            End If
+
+            If Me.PivotMeasures.Count > 0 Then
+                Me.mvarSmartTable.Measures.Clear()
+                For Each myPivotMeasure In Me.PivotMeasures
+                    Me.mvarSmartTable.Measures.Add(myPivotMeasure.Measure)
+                Next
+            End If
+
+            ' Rows are parsed after measures are loaded and before cell notes are added.
+            Me.mvarSmartTable.ParseRows(myRowsXML)
+
+            If Me.PivotCellNotes.Count > 0 Then
+                For Each myPivotCellNote In Me.PivotCellNotes
+                    Me.mvarSmartTable.CellNotes.Add(myPivotCellNote.CellNote)
+                Next
+                ' Emptied after copying, so a later call adds only the notes collected again.
+                Me.PivotCellNotes.Clear()
+            End If
+
+            Return True
+
+        Catch ex As Exception
+            GoTo CloseOut
+        End Try
+
+CloseOut:
+        ' Reached only after an exception, so the result is False.
+        Me.OnPropertyChanged(Me, PivotTableEvents.OffBusy, Nothing)
+        Return myRtrBol
+
+    End Function
+
+    ''' <summary>
+    ''' Walks columns 0 to max row chain count - 1 of the given row. A chain count of 3 reads
+    ''' columns 0, 1 and 2. A count of 0 returns an empty collection.
+    ''' </summary>
+    Private Function GetSnapshotElements_Row(ByVal MyRow As Integer, Optional ByVal MyIncludeMeasure As Boolean = False) As Cydalio.Olap.Data.StaticMembers
+        Dim myStaticMembers As New Cydalio.Olap.Data.StaticMembers
+        Dim myMaxChainCount As Integer
+        Dim myStaticMember As Cydalio.Olap.Data.StaticMember
+        Dim J As Integer, C As Integer
+        Dim newMyIncludeMeasure As Boolean
+        Dim isMember As Boolean, isIncluded As Boolean
+
+        myMaxChainCount = Me.ParseQueryAsSnapShot_GetMaxRowChainCount
+        newMyIncludeMeasure = MyIncludeMeasure
+
+        'Making a logic that this method can be used by adv and snapshotpivot table 
+        'For Adv PivotTable, Myincludeemasure must be true 
+        '================================================================================
+        If newMyIncludeMeasure = True Then
+            isMember = (myMaxChainCount > 0)
+            If isMember = True Then
+                For C = 0 To myMaxChainCount - 1      'Get all the Members
+                    ' Only elements whose exact type is StaticMember are taken. Nothing and other
+                    ' element types are skipped.
+                    isIncluded = (Me.intGetSnapshotElement(MyRow, C) Is Nothing = False AndAlso _
+                            Me.intGetSnapshotElement(MyRow, C).GetType Is GetType(Cydalio.Olap.Data.StaticMember))
+
+                    If isIncluded = True Then
+                        myStaticMember = CType(Me.intGetSnapshotElement(MyRow, C), Cydalio.Olap.Data.StaticMember)
+                        myStaticMembers.Add(myStaticMember)
+                    End If
+                Next
+            End If
+        Else
+            isIncluded = (myMaxChainCount > 0)
+            If isIncluded = True Then
+                For J = 0 To myMaxChainCount - 1      'Get all the Members except measures
+                    isMember = (Me.intGetSnapshotElement(MyRow, J) Is Nothing = False AndAlso _
+                            Me.intGetSnapshotElement(MyRow, J).GetType Is GetType(Cydalio.Olap.Data.StaticMember))
+
+                    If isMember = True Then
+                        myStaticMember = CType(Me.intGetSnapshotElement(MyRow, J), Cydalio.Olap.Data.StaticMember)
+                        ' When measures are excluded, a member is dropped only if its LN exactly
+                        ' matches this level name, by case-sensitive comparison.
+                        isIncluded = Not myStaticMember.LN.Equals("[Measures].[MeasuresLevel]")
+
+                        If isIncluded = True Then
+                            myStaticMembers.Add(myStaticMember)
+                        End If
+                    End If
+                Next
+            End If
+        End If
+        '================================================================================
+
+        Return myStaticMembers
+
+    End Function
+
+    ''' <summary>
+    ''' Walks rows 0 to max chain count - 1 of the given column. It uses
+    ''' ParseQueryAsSnapShot_GetMaxChainCount, not the row chain count.
+    ''' </summary>
+    Private Function GetSnapshotElements_Column(ByVal MyColumn As Integer, Optional ByVal MyIncludeMeasure As Boolean = False) As Cydalio.Olap.Data.StaticMembers
+        Dim myStaticMembers As New Cydalio.Olap.Data.StaticMembers
+        Dim myMaxChainCount As Integer
+        Dim myStaticMember As Cydalio.Olap.Data.StaticMember
+        Dim J As Integer, C As Integer
+        Dim newMyIncludeMeasure As Boolean
+        Dim isMember As Boolean, isIncluded As Boolean
+
+        myMaxChainCount = Me.ParseQueryAsSnapShot_GetMaxChainCount
+        newMyIncludeMeasure = MyIncludeMeasure
+
+        'Making a logic this method can be used by adv and snapshotpivot table 
+        'For Adv PivotTable, Myincludeemasure must be true 
+        '================================================================================
+        If newMyIncludeMeasure = True Then
+            isMember = (myMaxChainCount > 0)
+            If isMember = True Then
+                For C = 0 To myMaxChainCount - 1      'Get all the Members
+                    isIncluded = (Me.intGetSnapshotElement(C, MyColumn) Is Nothing = False AndAlso _
+                            Me.intGetSnapshotElement(C, MyColumn).GetType Is GetType(Cydalio.Olap.Data.StaticMember))
+
+                    If isIncluded = True Then
+                        myStaticMember = CType(Me.intGetSnapshotElement(C, MyColumn), Cydalio.Olap.Data.StaticMember)
+                        myStaticMembers.Add(myStaticMember)
+                    End If
+                Next
+            End If
+        Else
+            isIncluded = (myMaxChainCount > 0)
+            If isIncluded = True Then
+                For J = 0 To myMaxChainCount - 1      'Get all the Members except measures
+                    isMember = (Me.intGetSnapshotElement(J, MyColumn) Is Nothing = False AndAlso _
+                            Me.intGetSnapshotElement(J, MyColumn).GetType Is GetType(Cydalio.Olap.Data.StaticMember))
+
+                    If isMember = True Then
+                        myStaticMember = CType(Me.intGetSnapshotElement(J, MyColumn), Cydalio.Olap.Data.StaticMember)
+                        ' Same exact, case-sensitive match as in the row variant. Keep the two
+                        ' literals in step.
+                        isIncluded = Not myStaticMember.LN.Equals("[Measures].[MeasuresLevel]")
+
+                        If isIncluded = True Then
+                            myStaticMembers.Add(myStaticMember)
+                        End If
+                    End If
+                Next
+            End If
+        End If
+        '================================================================================
+
+        Return myStaticMembers
+
+    End Function
+
+#End Region
+End Class

@@ -1,0 +1,275 @@
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapParser
+Imports Microsoft.AnalysisServices.AdomdClient
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Common
+Imports Cydalio.OlapServer
+Imports Cydalio.OlapServer.Adomd
+Imports Cydalio.Solutions
+
+Public Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region "PivotTable Overrides"
+
+    Public Overrides Function GetCellValue(ByVal MyRow As Integer, ByVal MyCol As Integer) As Object
+        'Manage special scenarios...
+        Dim mCellValue As Object = GetFlexGridCellTag(MyRow, MyCol)
+        ' An untagged cell has no cube data behind it, so the grid's own text is returned.
+        If mCellValue Is Nothing Then Return MyBase.GetCellValue(MyRow, MyCol)
+
+        Dim mdxCell As Microsoft.AnalysisServices.AdomdClient.Cell
+        Dim mStaticCell As StaticCell
+        ' Tags are matched by exact runtime type, so a subclass of any of these types falls
+        ' through and yields Nothing.
+        If mCellValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell) Then
+            mdxCell = CType(mCellValue, Microsoft.AnalysisServices.AdomdClient.Cell)
+            If mdxCell Is Nothing Then Return Nothing
+            If mdxCell.Value Is Nothing Then Return Nothing
+            If mdxCell.FormattedValue Is Nothing Then Return mdxCell.Value
+            If String.IsNullOrEmpty(mdxCell.FormattedValue) Then Return mdxCell.Value
+            ' If the grid text no longer matches the cube's formatted value, the grid text
+            ' wins over the cube cell.
+            If Not mdxCell.FormattedValue.Equals(MyBase.GetCellValue(MyRow, MyCol)) Then Return MyBase.GetCellValue(MyRow, MyCol)
+            ' A percentage returns the raw value rather than its text, e.g. 0.25 instead of
+            ' "25%".
+            If mdxCell.FormattedValue.Contains("%") Then
+                If IsNumeric(mdxCell.Value) Then Return mdxCell.Value
+                Return mdxCell.Value
+            End If
+            ' Numeric values are returned raw so callers can compute with them; only
+            ' non-numeric cells return formatted text.
+            If IsNumeric(mdxCell.Value) Then Return mdxCell.Value
+            Return mdxCell.FormattedValue
+        ElseIf mCellValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.MemberProperty) Then
+            Return MyBase.GetCellValue(MyRow, MyCol)
+        ElseIf mCellValue.GetType Is GetType(StaticCell) Then
+            mStaticCell = CType(mCellValue, StaticCell)
+            If mStaticCell.VA Is Nothing Then Return Nothing
+            If mStaticCell.FV Is Nothing Then Return mStaticCell.VA
+            If String.IsNullOrEmpty(mStaticCell.FV) Then Return mStaticCell.VA
+            ' A tag on a static cell must itself be a StaticCell, or this cast throws; the
+            ' result is both formatted values on two lines.
+            If mStaticCell.Tag IsNot Nothing Then Return mStaticCell.FV & vbCrLf & CType(mStaticCell.Tag, StaticCell).FV
+            If mStaticCell.FV.Contains("%") Then
+                If IsNumeric(mStaticCell.VA) Then Return mStaticCell.VA
+                Return mStaticCell.VA
+            End If
+            If IsNumeric(mStaticCell.VA) Then Return mStaticCell.VA
+            Return mStaticCell.FV
+        End If
+
+        Return Nothing
+    End Function
+
+#End Region
+
+#Region " Actions "
+
+    Private Sub OnRunAction(ByVal MySender As Object, ByVal e As EventArgs)
+        If MySender Is Nothing Then Exit Sub
+        If MySender.GetType IsNot GetType(ToolStripMenuItem) Then Exit Sub
+
+        Dim mnuAction As ToolStripMenuItem = CType(MySender, ToolStripMenuItem)
+
+        If mnuAction Is Nothing Then Exit Sub
+        If mnuAction.Tag Is Nothing Then Exit Sub
+        ' Only an exact Action tag is run; any other tag is ignored without error.
+        If mnuAction.Tag.GetType IsNot GetType(Cydalio.Connectors.Olap.Action) Then Exit Sub
+
+        Dim mAction As Cydalio.Connectors.Olap.Action = CType(mnuAction.Tag, Cydalio.Connectors.Olap.Action)
+        Dim mType As ActionTypeEnum = mAction.Type
+
+        If mType = ActionTypeEnum.Url Then
+            ' URL actions are not opened here; the host receives them through the
+            ' ShowReportRequested event.
+            Me.OnPropertyChanged(Me, PivotTableEvents.ShowReportRequested, mAction)
+        ElseIf mType = ActionTypeEnum.DrillThrough Then
+
+            Dim mOlapDrillThrough As New OlapDrillThrough(Me)
+            ' The handler is attached before the drill-through steps run, so an export raised
+            ' during any of them is received.
+            AddHandler mOlapDrillThrough.ExportToExcel, AddressOf ExportToExcel
+
+            mOlapDrillThrough.RunExcelReports(mAction)
+            mOlapDrillThrough.OlapRowset(SelectedConnection)
+            mOlapDrillThrough.DrillThrough()
+            mOlapDrillThrough.RunDrillThrough()
+        End If
+
+    End Sub
+
+
+    Private Sub ExportToExcel(ByRef MySender As C1FlexGrid)
+
+    End Sub
+
+
+#End Region
+
+#Region " Creates Cell-Button "
+
+    Private Sub SetDrilledDownCell(ByVal MyGridRow As Integer, ByVal MyGridColumn As Integer, ByVal MyAxis As PivotAxisIndex, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level, ByVal MyStyle As C1.Win.C1FlexGrid.CellStyle)
+        Dim mYAxisBaseColumn As Integer
+        Dim mYAxisBaseRow As Integer
+        Dim mRowMemberExists As Boolean
+        Dim mPrevColumnValue As Object
+        Dim mPrevColumnMember As Microsoft.AnalysisServices.AdomdClient.Member
+        Dim mRowPivotMember As PivotMember
+        Dim mColumnMemberExists As Boolean
+        Dim mPrevRowValue As Object
+        Dim mPrevRowMember As Microsoft.AnalysisServices.AdomdClient.Member
+        Dim mColumnPivotMember As PivotMember
+
+        mYAxisBaseRow = Me.YAxisBaseRow
+        mYAxisBaseColumn = MyBase.YAxisBaseColumn
+
+        Select Case MyAxis
+            Case PivotAxisIndex.RowAxis
+
+                mRowMemberExists = False
+
+                ' The first header column has no left neighbour to compare with.
+                If MyGridColumn > mYAxisBaseColumn Then
+
+                    'Get left value
+                    mPrevColumnValue = GetFlexGridCellTag(MyGridRow, MyGridColumn - 1)
+
+                    ' Only a raw ADOMD Member on the left counts. A PivotMember written by
+                    ' this method does not, so a neighbour built here is never reused.
+                    If mPrevColumnValue IsNot Nothing AndAlso mPrevColumnValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+
+                        mPrevColumnMember = CType(mPrevColumnValue, Microsoft.AnalysisServices.AdomdClient.Member)
+
+                        ' A repeated member shares the left cell's text and tag, so both cells
+                        ' refer to the same member.
+                        If mPrevColumnMember IsNot Nothing AndAlso String.Equals(mPrevColumnMember.UniqueName, MyMember.UniqueName) Then
+                            'Same member as the left cell...
+                            SetCellValue(MyGridRow, MyGridColumn, MyBase.GetCellValue(MyGridRow, MyGridColumn - 1))
+                            SetFlexGridCellTag(MyGridRow, MyGridColumn, mPrevColumnValue)
+                            DrawMemberButton(MyGridRow, MyGridColumn, MyStyle)
+                            mRowMemberExists = True
+                        End If
+
+                    End If
+
+                End If
+
+                If Not mRowMemberExists Then
+                    ' Build pivot member...
+                    mRowPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, PivotAxisIndex.RowAxis, MyLevel)
+                    mRowPivotMember.Member = MyMember
+
+                    ' The " -- " prefix marks a newly drilled-down member in the header.
+                    SetCellValue(MyGridRow, MyGridColumn, " -- " & MyMember.Caption)
+                    SetFlexGridCellTag(MyGridRow, MyGridColumn, mRowPivotMember)
+                    DrawMemberButton(MyGridRow, MyGridColumn, MyStyle)
+                End If
+
+            Case PivotAxisIndex.ColumnAxis
+
+                mColumnMemberExists = False
+
+                ' Mirrors the row-axis case, comparing against the cell above instead of the
+                ' cell to the left.
+                If MyGridRow > mYAxisBaseRow Then
+
+                    'Get upper value
+                    mPrevRowValue = GetFlexGridCellTag(MyGridRow - 1, MyGridColumn)
+
+                    If mPrevRowValue IsNot Nothing AndAlso mPrevRowValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+
+                        mPrevRowMember = CType(mPrevRowValue, Microsoft.AnalysisServices.AdomdClient.Member)
+
+                        If mPrevRowMember IsNot Nothing AndAlso String.Equals(mPrevRowMember.UniqueName, MyMember.UniqueName) Then
+                            'Same member as the upper cell...
+                            SetCellValue(MyGridRow, MyGridColumn, MyBase.GetCellValue(MyGridRow - 1, MyGridColumn))
+                            SetFlexGridCellTag(MyGridRow, MyGridColumn, mPrevRowValue)
+                            DrawMemberButton(MyGridRow, MyGridColumn, MyStyle)
+                            mColumnMemberExists = True
+                        End If
+
+                    End If
+
+                End If
+
+                If Not mColumnMemberExists Then
+                    ' Build pivot member...
+                    mColumnPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, PivotAxisIndex.ColumnAxis, MyLevel)
+                    mColumnPivotMember.Member = MyMember
+
+                    SetCellValue(MyGridRow, MyGridColumn, " -- " & MyMember.Caption)
+                    SetFlexGridCellTag(MyGridRow, MyGridColumn, mColumnPivotMember)
+                    DrawMemberButton(MyGridRow, MyGridColumn, MyStyle)
+                End If
+
+        End Select
+    End Sub
+
+#End Region
+
+#Region " Pivot Table Layout Drill / Undrill "
+
+    Private Sub OnDisplayHierarchyView(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyMode As PivotDisplayMode)
+
+        Dim mModeChanged As Boolean
+        Dim mParserHierarchy As ParserHierarchy
+
+        mParserHierarchy = Nothing
+
+        ' The control-wide display mode is always left as Hidden, whatever mode is requested.
+        If mvarDisplayMode <> PivotDisplayMode.Hidden Then
+            mvarDisplayMode = PivotDisplayMode.Hidden
+        End If
+
+        mModeChanged = False
+
+        ' The columns axis is checked first. The rows axis is only searched when the columns
+        ' axis gives no parser hierarchy.
+        mParserHierarchy = CType(mvarParserBuilder.ColumnsAxis.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+
+        If mParserHierarchy IsNot Nothing Then
+            If mParserHierarchy.DisplayMode <> MyMode Then
+                mModeChanged = True
+                mParserHierarchy.DisplayMode = MyMode
+
+                ' Pivot axis 0 holds the column hierarchies; their layout entries must match
+                ' the parser's mode.
+                For Each mTopAxisHierarchy As PivotHierarchy In Me.PivotLayout.PivotAxes(0).PivotHierarchies
+                    If String.Equals(mTopAxisHierarchy.Hierarchy.UniqueName, MyHierarchy.UniqueName) Then
+                        mTopAxisHierarchy.DisplayMode = MyMode
+                    End If
+                Next
+            End If
+        Else
+            mParserHierarchy = CType(mvarParserBuilder.RowsAxis.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+        End If
+
+        If mParserHierarchy IsNot Nothing Then
+            ' After a columns-axis update the mode already equals MyMode, so this block does
+            ' not apply it a second time.
+            If mParserHierarchy.DisplayMode <> MyMode Then
+                mModeChanged = True
+                mParserHierarchy.DisplayMode = MyMode
+
+                ' Pivot axis 1 holds the row hierarchies.
+                For Each mBottomAxisHierarchy As PivotHierarchy In Me.PivotLayout.PivotAxes(1).PivotHierarchies
+                    If String.Equals(mBottomAxisHierarchy.Hierarchy.UniqueName, MyHierarchy.UniqueName) Then
+                        mBottomAxisHierarchy.DisplayMode = MyMode
+                    End If
+                Next
+            End If
+        End If
+
+        ' Redraw only when some mode actually changed. A request for the current mode, or a
+        ' hierarchy on neither axis, leaves the grid as it is.
+        If mModeChanged Then
+            Me.RefreshPivotTable(False)
+        End If
+
+    End Sub
+
+#End Region
+End Class

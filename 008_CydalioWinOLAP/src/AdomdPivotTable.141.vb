@@ -1,0 +1,194 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Common.Math.Statistics
+
+Public Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region "Toolstrip Event Handlers"
+    ''' <summary>
+    ''' Reports the grid selection through OnPropertyChanged. It does nothing in design mode or
+    ''' when the selection is invalid.
+    ''' </summary>
+    Protected Overrides Sub OnGridLeftMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim gridRange As C1.Win.C1FlexGrid.CellRange
+        Dim vals As Array
+        Dim lowerBounds() As Integer
+        Dim colPos As Integer
+        Dim colCount As Integer
+        Dim stats As DescriptiveStatistics
+        Dim lengths() As Integer
+        Dim rowPos As Integer
+        Dim rowCount As Integer
+        Dim gridRow As Integer
+        Dim gridCol As Integer
+        Dim selectedValObject As Object
+        Dim pivotRangeSel As PivotRange
+        Dim Coordinate() As Integer
+        Dim t As Boolean
+        Dim ValueOnly As Boolean
+
+        t = DesignMode
+        If t Then
+            Return
+        End If
+
+        gridRange = MyBase.Grid.Selection
+        t = Not gridRange.IsValid
+        If t Then
+            Return
+        End If
+
+        t = gridRange.IsSingleCell
+        If t Then
+            ' A single cell reports the CellRange itself, not a PivotRange.
+            Me.OnPropertyChanged(Me, PivotTableEvents.SelectionChanged, CObj(gridRange))
+            Return
+        End If
+
+        ' A block that starts in a fixed header row or column raises no event.
+        t = gridRange.TopRow >= fixedRows AndAlso gridRange.LeftCol >= fixedCols
+        If t Then
+            rowCount = gridRange.r2 - gridRange.r1 + 1
+            colCount = gridRange.c2 - gridRange.c1 + 1
+
+            Coordinate = New Integer(1) {}
+            Coordinate(0) = rowCount
+            Coordinate(1) = colCount
+            lengths = Coordinate
+
+            Coordinate = New Integer(1) {}
+            Coordinate(0) = 1
+            Coordinate(1) = 1
+            lowerBounds = Coordinate
+
+            rowPos = 0
+            colPos = 0
+            ' The array is 1-based in both dimensions and sized to the whole block. A 3-row by
+            ' 2-column selection gives indices (1..3, 1..2) and Length 6.
+            vals = Array.CreateInstance(GetType(Double), lengths, lowerBounds)
+            stats = New DescriptiveStatistics()
+
+            For gridRow = gridRange.r1 To gridRange.r2
+                rowPos += 1
+                colPos = 0
+                For gridCol = gridRange.c1 To gridRange.c2
+                    selectedValObject = MyBase.GetPivotValue(gridRow, gridCol)
+                    t = Not (selectedValObject Is Nothing)
+                    If t Then
+                        ' The column index advances only for non-null cells, so values are
+                        ' packed to the left of each row and unused trailing slots stay 0.
+                        colPos += 1
+                        ' A non-null value that is not numeric is stored as 0.
+                        vals.SetValue(0, rowPos, colPos)
+                        t = IsNumeric(selectedValObject)
+                        If t Then
+                            ' Values below -1E+308 are stored as 0, and values above 1E+308
+                            ' are stored as 1E+308.
+                            ValueOnly = CDbl(selectedValObject) < -1.0E+308
+                            If ValueOnly Then
+                                vals.SetValue(0, rowPos, colPos)
+                            Else
+                                ValueOnly = CDbl(selectedValObject) > 1.0E+308
+                                If ValueOnly Then
+                                    vals.SetValue(1.0E+308, rowPos, colPos)
+                                Else
+                                    vals.SetValue(CDbl(selectedValObject), rowPos, colPos)
+                                End If
+                            End If
+                        End If
+                    End If
+                Next
+            Next
+
+            ValueOnly = vals IsNot Nothing AndAlso vals.Length > 0
+            If ValueOnly Then
+                ' Length counts every slot of the block, not just the filled ones, so any
+                ' selection of four or more cells, such as 2x2, produces statistics.
+                t = vals.Length > 3
+                If t Then
+                    stats.SetData(vals, False)
+                End If
+
+                pivotRangeSel = New PivotRange(gridRange.TopRow, gridRange.BottomRow, gridRange.LeftCol, gridRange.RightCol)
+
+                ValueOnly = vals.Length > 3
+                If ValueOnly Then
+                    pivotRangeSel.Data = stats
+                Else
+                    ' Listeners must handle both Data types: DescriptiveStatistics for more
+                    ' than three cells, or the raw 1-based Double array otherwise.
+                    pivotRangeSel.Data = vals
+                End If
+
+                Me.OnPropertyChanged(Me, PivotTableEvents.SelectionChanged, CObj(pivotRangeSel))
+            End If
+        End If
+    End Sub
+
+
+#Region "Draw"
+
+    ''' <summary>
+    ''' Returns a new StringFormat on every call. The caller owns it and must dispose it.
+    ''' </summary>
+    Private Function GetDrawFormat(ByVal MyCellStyle As C1.Win.C1FlexGrid.CellStyle) As StringFormat
+        Dim sFormat As StringFormat = New StringFormat
+        With sFormat
+            ' Text stays on one line and is shortened with an ellipsis instead of wrapping.
+            .FormatFlags = StringFormatFlags.NoClip Or StringFormatFlags.NoWrap
+            .Trimming = StringTrimming.EllipsisCharacter
+            .LineAlignment = StringAlignment.Near
+            ' Center/Center remains the default for any TextAlign value not listed in the
+            ' Select below.
+            .LineAlignment = StringAlignment.Center
+            .Alignment = StringAlignment.Center
+
+            ' General alignments are drawn horizontally centred.
+            Select Case CInt(MyCellStyle.TextAlign)
+                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Center
+                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterTop
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Near
+                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterBottom
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Far
+                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
+                    .Alignment = StringAlignment.Near
+                    .LineAlignment = StringAlignment.Center
+                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftTop
+                    .Alignment = StringAlignment.Near
+                    .LineAlignment = StringAlignment.Near
+                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom
+                    .Alignment = StringAlignment.Near
+                    .LineAlignment = StringAlignment.Far
+                Case C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
+                    .Alignment = StringAlignment.Far
+                    .LineAlignment = StringAlignment.Center
+                Case C1.Win.C1FlexGrid.TextAlignEnum.RightTop
+                    .Alignment = StringAlignment.Far
+                    .LineAlignment = StringAlignment.Near
+                Case C1.Win.C1FlexGrid.TextAlignEnum.RightBottom
+                    .Alignment = StringAlignment.Far
+                    .LineAlignment = StringAlignment.Far
+                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralCenter
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Center
+                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralTop
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Near
+                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralBottom
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Far
+            End Select
+
+            Return sFormat
+        End With
+    End Function
+
+#End Region
+
+#End Region
+
+End Class

@@ -1,0 +1,155 @@
+Imports Cydalio.Common
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.OlapParser
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP.Source
+
+''' <summary>
+''' This class represent the Pivot Table.
+''' </summary>
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' Runs a create, update or delete of a calculated member and re-runs the query when an
+    ''' axis changed. Create expects a Hierarchy; update and delete expect a CalculatedMember.
+    ''' Nothing or any other type does nothing. The type test is exact, so derived types are
+    ''' ignored too.
+    ''' </summary>
+    Private Sub DoCalculatedMemberOperation(ByVal MyOperation As PivotTableOperations, MyObject As Object)
+        Dim mvarMdx As String
+        Dim mvarCalculatedMember As CalculatedMember
+        Dim mvarHierarchy As Hierarchy
+        Dim mvarAxis As PivotAxisIndex
+        Dim mvarDialogCalculatedMember As DialogPivotCalculatedMember
+        Dim mvarParserHierarchy As ParserHierarchy
+
+        Dim mvarTempCalculatedMember As CalculatedMember
+        Dim mvarTempHierarchy As Hierarchy
+        Dim mvarSave As Boolean
+        Dim mvarTempAxis As PivotAxisIndex
+
+        Dim mvarDialogTempCalculatedMember As DialogPivotCalculatedMember
+        Dim mvarTempParserHierarchy As ParserHierarchy
+
+        Dim mvarNewTempCalculatedMember As CalculatedMember
+
+        Dim mvarNewTempHierarchy As Hierarchy
+        Dim mvarNewTempParserHierarchy As ParserHierarchy
+        Dim mvarNewTempAxis As PivotAxisIndex
+
+        mvarMdx = String.Empty
+        Select Case MyOperation
+            Case PivotTableOperations.CalculatedMemberCreate
+                If MyObject Is Nothing Then Exit Sub
+                If MyObject.GetType Is GetType(Hierarchy) Then
+                    mvarHierarchy = MyObject
+                    mvarAxis = GetTableAxisIndex(mvarHierarchy)
+                    ' A hierarchy on no axis has nowhere to place the member, so the dialog is
+                    ' never shown.
+                    If mvarAxis = PivotAxisIndex.NullAxis Then Exit Sub
+                    mvarCalculatedMember = Nothing
+                    mvarDialogCalculatedMember = New DialogPivotCalculatedMember(Me, mvarHierarchy, Images, HasColoredIcons, Me)
+                    Using mvarDialogCalculatedMember
+                        mvarDialogCalculatedMember.CalculatedMember = Nothing
+                        mvarDialogCalculatedMember.ShowDialog(Me)
+                        ' Only a dirty dialog yields a member. Otherwise it stays Nothing and
+                        ' the query is left unchanged.
+                        If mvarDialogCalculatedMember.IsDirty = True Then
+                            mvarCalculatedMember = mvarDialogCalculatedMember.CalculatedMember
+                        End If
+                    End Using
+                    If mvarCalculatedMember IsNot Nothing Then
+                        mvarParserHierarchy = Nothing
+                        Select Case mvarAxis
+                            ' On the slicer axis no member is added and the MDX stays empty,
+                            ' so no query is run.
+                            Case PivotAxisIndex.AxisSlicer
+                                mvarParserHierarchy = ParserBuilder.AxisSlicer.Hierarchies(mvarHierarchy.DimensionHierarchyName)
+                            Case PivotAxisIndex.AxisColumns
+                                mvarParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarHierarchy.DimensionHierarchyName)
+                                ' The member is added before the rebuild so that the rebuilt
+                                ' MDX includes it.
+                                ParserBuilder.AxisColumns.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
+                                ParserBuilder.AxisColumns.RebuildAxis(mvarAxis, False)
+                                mvarMdx = mvarParserBuilder.MDX
+                            Case PivotAxisIndex.AxisRows
+                                mvarParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarHierarchy.DimensionHierarchyName)
+                                ParserBuilder.AxisRows.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
+                                ParserBuilder.AxisRows.RebuildAxis(mvarAxis, False)
+                                mvarMdx = mvarParserBuilder.MDX
+                        End Select
+                    End If
+                End If
+            Case PivotTableOperations.CalculatedMemberUpdate
+                If MyObject Is Nothing Then Exit Sub
+                If MyObject.GetType Is GetType(CalculatedMember) Then
+                    mvarTempCalculatedMember = MyObject
+                    mvarTempHierarchy = CType(MyObject, CalculatedMember).Hierarchy
+                    ' A member without a hierarchy cannot be matched to an axis, so the update
+                    ' stops here.
+                    If mvarTempHierarchy Is Nothing Then Exit Sub
+                    mvarTempAxis = GetTableAxisIndex(mvarTempHierarchy)
+                    mvarSave = False
+                    If mvarTempAxis = PivotAxisIndex.NullAxis Then Exit Sub
+                    mvarDialogTempCalculatedMember = New DialogPivotCalculatedMember(Me, mvarTempCalculatedMember, Images, HasColoredIcons, Me)
+                    Using mvarDialogTempCalculatedMember
+                        mvarDialogTempCalculatedMember.CalculatedMember = mvarTempCalculatedMember
+                        mvarDialogTempCalculatedMember.ShowDialog(Me)
+                        ' Nothing is read back from the dialog. Only the dirty flag decides
+                        ' whether the axis is rebuilt.
+                        If mvarDialogTempCalculatedMember.IsDirty = True Then
+                            mvarSave = True
+                        End If
+                    End Using
+                    If mvarSave = True Then
+                        mvarTempParserHierarchy = Nothing
+                        ' Only column and row axes are rebuilt. A member on the slicer leaves
+                        ' the MDX empty.
+                        Select Case mvarTempAxis
+                            Case PivotAxisIndex.AxisColumns
+                                mvarTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
+                                ParserBuilder.AxisColumns.RebuildAxis(mvarTempAxis, True)
+                                mvarMdx = mvarParserBuilder.MDX
+                            Case PivotAxisIndex.AxisRows
+                                mvarTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
+                                ParserBuilder.AxisRows.RebuildAxis(mvarTempAxis, True)
+                                mvarMdx = mvarParserBuilder.MDX
+                        End Select
+                    End If
+                End If
+            Case PivotTableOperations.CalculatedMemberDelete
+                If MyObject Is Nothing Then Exit Sub
+                If MyObject.GetType Is GetType(CalculatedMember) Then
+                    mvarNewTempCalculatedMember = MyObject
+                    mvarNewTempHierarchy = CType(MyObject, CalculatedMember).Hierarchy
+                    ' A member without a hierarchy cannot be matched to an axis, so the delete
+                    ' stops here.
+                    If mvarNewTempHierarchy Is Nothing Then Exit Sub
+                    mvarNewTempAxis = GetTableAxisIndex(mvarNewTempHierarchy)
+                    mvarNewTempParserHierarchy = Nothing
+                    ' No NullAxis check is needed here, because only the column and row cases
+                    ' act. Any other axis leaves the MDX empty.
+                    Select Case mvarNewTempAxis
+                        Case PivotAxisIndex.AxisColumns
+                            mvarNewTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            ' The member is removed before the rebuild so that the new MDX no
+                            ' longer refers to it.
+                            ParserBuilder.AxisColumns.RemoveCalculatedMember(mvarNewTempCalculatedMember)
+                            ParserBuilder.AxisColumns.RebuildAxis(mvarNewTempAxis, True)
+                            mvarMdx = mvarParserBuilder.MDX
+                        Case PivotAxisIndex.AxisRows
+                            mvarNewTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            ParserBuilder.AxisRows.RemoveCalculatedMember(mvarNewTempCalculatedMember)
+                            ParserBuilder.AxisRows.RebuildAxis(mvarNewTempAxis, True)
+                            mvarMdx = mvarParserBuilder.MDX
+                    End Select
+                End If
+        End Select
+        ' An empty MDX means a cancelled dialog, an unhandled axis or a rejected argument. In
+        ' those cases the current result is kept and no query is run.
+        If Not String.IsNullOrEmpty(mvarMdx) Then
+            ExecuteQuery(mvarMdx, False)
+        End If
+    End Sub
+End Class

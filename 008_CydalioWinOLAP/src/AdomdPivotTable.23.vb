@@ -1,0 +1,123 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Connectors.Olap
+
+Public Partial Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region "Axis"
+
+    ''' <summary>
+    ''' Lays out merged header cells for the column axis (Axes(0)), then the row axis (Axes(1)).
+    ''' Returns without spanning anything when there is no data, no axes or no measures.
+    ''' </summary>
+    Private Sub CreateSpanRanges()
+        Dim measureCount As Integer
+        Dim hasMeasures As Boolean
+        Dim colHier As PivotHierarchy
+        Dim rowHier As PivotHierarchy
+        Dim totalRange As PivotRange
+        Dim col As Integer
+        Dim hierCount As Integer
+        Dim rowCount As Integer
+        Dim colCount As Integer
+        Dim measureIndex As Integer
+
+        If Me.PivotData Is Nothing Then Exit Sub
+        If Me.PivotData.Axes Is Nothing Then Exit Sub
+        If Me.PivotData.Axes.Count <= 0 Then Exit Sub
+        If Me.PivotData.Measures.Count <= 0 Then Exit Sub
+
+        measureCount = Me.PivotData.Measures.Count
+        rowCount = Me.PivotData.GetRowCount(True)
+        colCount = Me.PivotData.GetColumnCount(True)
+        hasMeasures = Me.PivotData.Axes(0).HasMeasures
+        measureIndex = 0
+
+        'Column axis
+        If hasMeasures Then
+            If Me.PivotData.Axes(0).Hierarchies.Count > 0 Then
+                For Each colHier In Me.PivotData.Axes(0).Hierarchies
+                    If colHier.Dimension.IsMeasure Then measureIndex = colHier.Position
+                Next
+                Select Case Me.PivotData.MeasuresPosition
+                    Case MeasurePositionEnum.Auto
+                        SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+                    Case MeasurePositionEnum.Columns, MeasurePositionEnum.Rows
+                        measureCount = 1
+                        SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+                    Case MeasurePositionEnum.Both
+                        SpanColumnMeasures(Me.PivotData.Axes(0).Hierarchies, measureCount)
+                End Select
+            End If
+        Else
+            hierCount = Me.PivotData.Axes(0).Hierarchies.Count
+            If hierCount = 1 Then
+                SpanColumnHierarchy(Me.PivotData.Axes(0).Hierarchies(0))
+            ElseIf hierCount > 1 Then
+                SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+            End If
+        End If
+
+        'Row axis
+        If Me.PivotData.Axes.Count <= 1 Then Exit Sub
+
+        ' Reset, because the column-axis branch may have set measureCount to 1.
+        measureCount = Me.PivotData.Measures.Count
+        If measureCount > 1 Then
+            ' A row axis without measures counts as a single measure.
+            If Not Me.PivotData.Axes(1).HasMeasures Then measureCount = 1
+        End If
+        hasMeasures = Me.PivotData.Axes(1).HasMeasures
+        measureIndex = 0
+
+        If hasMeasures Then
+            ' A row axis holding only the measures hierarchy gets no spans and no grand-total
+            ' row.
+            If Me.PivotData.Axes(1).Hierarchies.Count = 1 Then Exit Sub
+            For Each rowHier In Me.PivotData.Axes(1).Hierarchies
+                If rowHier.Dimension.IsMeasure Then measureIndex = rowHier.Position
+            Next
+            Select Case Me.PivotData.MeasuresPosition
+                Case MeasurePositionEnum.Auto
+                    SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+                Case MeasurePositionEnum.Columns, MeasurePositionEnum.Rows
+                    measureCount = 1
+                    SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+                Case MeasurePositionEnum.Both
+                    SpanRowMeasures(Me.PivotData.Axes(1).Hierarchies, measureCount)
+            End Select
+        Else
+            hierCount = Me.PivotData.Axes(1).Hierarchies.Count
+            If hierCount = 1 Then
+                If Me.PivotData.Axes(1).Hierarchies(0).Levels.Count = 1 Then
+                    SpanRowHierarchy(Me.PivotData.Axes(1).Hierarchies(0))
+                    ' A row axis with one single-level hierarchy returns here, so it never
+                    ' gets a grand-total row.
+                    Exit Sub
+                Else
+                    SpanRowHierarchy(Me.PivotData.Axes(1).Hierarchies(0))
+                End If
+            ElseIf hierCount > 1 Then
+                SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+            End If
+
+            'Grand total row
+            If Me.Rows.Count > Me.FirstDataRow Then
+                Me.Rows.Count += 1
+                CreateRowSumStyle(Me.Rows.Count - 1, True)
+                For col = 0 To Me.ColumnCount - 1
+                    Me.SetData(Me.Rows.Count - 1, col, "Total")
+                    ' Each column takes the cell style of the first data row.
+                    Me.SetCellStyle(Me.Rows.Count - 1, col, Me.GetCellStyle(Me.FirstDataRow, col))
+                Next
+                ' One span covers the whole row, so "Total" shows once across all columns.
+                totalRange = New PivotRange(Me.Rows.Count - 1, Me.Rows.Count - 1, 0, Me.ColumnCount - 1)
+                totalRange.Text = "Total"
+                Me.SpanRanges.Add(totalRange)
+            End If
+        End If
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,284 @@
+Imports Microsoft.AnalysisServices.AdomdClient
+ 
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Olap.Data
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' Looks for the member's parent hierarchy on axis 0 first, then on axis 1. It returns 0 or 1
+    ''' for the first axis whose hierarchies include that unique name, otherwise None.
+    ''' </summary>
+    Private Function GetTableAxisIndex(ByRef MyAdomdMember As Member) As PivotAxisIndex
+        Dim myAxisIndex As PivotAxisIndex = PivotAxisIndex.None
+        Dim myCube As Cube
+
+        If myAxisIndex = PivotAxisIndex.None Then
+            If Me.Layout.Axes Is Nothing Then
+                Return myAxisIndex
+            End If
+            If Me.Layout.Axes.Count > 0 Then
+                ' If axis 0 has no hierarchies, the method returns None here and never checks axis
+                ' 1.
+                If Me.Layout.Axes (0).Hierarchies.Count > 0 Then
+                    myCube = Me.Cube
+                    ' The member is matched by its parent hierarchy's unique name, not by the
+                    ' member itself. A non-Nothing lookup result counts as a match.
+                    If Not Me.Layout.Axes (0).Hierarchies (AdomdHelper.GetParentHeirarchyUniqueName (myCube, MyAdomdMember)) Is Nothing Then
+                        Return 0
+                    End If
+                Else
+                    Return myAxisIndex
+                End If
+            Else
+                Return myAxisIndex
+            End If
+        End If
+
+        ' This is reached only when axis 0 exists, has hierarchies and lacks the name.
+        If myAxisIndex = PivotAxisIndex.None Then
+            If Me.Layout.Axes Is Nothing Then
+                Return myAxisIndex
+            End If
+            If Me.Layout.Axes.Count > 1 Then
+                If Me.Layout.Axes (1).Hierarchies.Count > 0 Then
+                    myCube = Me.Cube
+                    If Not Me.Layout.Axes (1).Hierarchies (AdomdHelper.GetParentHeirarchyUniqueName (myCube, MyAdomdMember)) Is Nothing Then
+                        Return 1
+                    End If
+                Else
+                    Return myAxisIndex
+                End If
+            Else
+                Return myAxisIndex
+            End If
+        End If
+
+        Return myAxisIndex
+    End Function
+
+    ''' <summary>
+    ''' Same search as the Member overload, but it uses the hierarchy's own unique name. Axis 0 is
+    ''' checked first, and an empty axis 0 ends the search with None.
+    ''' </summary>
+    Private Function GetTableAxisIndex(ByRef MyHierarchy As Cydalio.Connectors.Olap.Hierarchy) As PivotAxisIndex
+        Dim myAxisIndex As PivotAxisIndex = PivotAxisIndex.None
+
+        If myAxisIndex = PivotAxisIndex.None Then
+            If Me.Layout.Axes Is Nothing Then
+                Return myAxisIndex
+            End If
+            If Me.Layout.Axes.Count > 0 Then
+                If Me.Layout.Axes (0).Hierarchies.Count > 0 Then
+                    If Not Me.Layout.Axes (0).Hierarchies (MyHierarchy.UniqueName) Is Nothing Then
+                        Return 0
+                    End If
+                Else
+                    Return myAxisIndex
+                End If
+            Else
+                Return myAxisIndex
+            End If
+        End If
+
+        If myAxisIndex = PivotAxisIndex.None Then
+            If Me.Layout.Axes Is Nothing Then
+                Return myAxisIndex
+            End If
+            If Me.Layout.Axes.Count > 1 Then
+                If Me.Layout.Axes (1).Hierarchies.Count > 0 Then
+                    If Not Me.Layout.Axes (1).Hierarchies (MyHierarchy.UniqueName) Is Nothing Then
+                        Return 1
+                    End If
+                Else
+                    Return myAxisIndex
+                End If
+            Else
+                Return myAxisIndex
+            End If
+        End If
+
+        Return myAxisIndex
+    End Function
+
+    ''' <summary>
+    ''' Collects the cube members in the headers of cell (MyRow, MyColumn). It walks every row of
+    ''' column MyColumn first, then every column of row MyRow, so the result keeps that order. Cells
+    ''' may hold a Member directly or a PivotMember that wraps one. Any other content is skipped.
+    ''' </summary>
+    Private Function GetDrillDownElements(ByVal MyRow As Integer, ByVal MyColumn As Integer, Optional ByVal MyIncludeMeasure As Boolean = False) As AdomdMembers
+        Dim myAdomdMembers As AdomdMembers
+        Dim rowCount As Integer
+        Dim columnCount As Integer
+        Dim myAdomdMember As Member
+        Dim r As Integer
+        Dim c As Integer
+        Dim rowPivotMember As PivotMember
+        Dim columnPivotMember As PivotMember
+
+        myAdomdMembers = New AdomdMembers
+
+        rowCount = Me.RowCount
+        columnCount = Me.ColumnCount
+
+        If MyIncludeMeasure = True Then
+            If rowCount > 0 Then
+                For r = 0 To rowCount - 1
+                    ' GetType Is compares exact types, so subclasses of Member or PivotMember are
+                    ' not picked up.
+                    If Not Me (r, MyColumn) Is Nothing AndAlso
+                            Me (r, MyColumn).GetType Is GetType(Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                        myAdomdMembers.Add (myAdomdMember)
+                    ElseIf Not Me (r, MyColumn) Is Nothing AndAlso
+                            Me (r, MyColumn).GetType Is GetType(PivotMember) Then
+                        rowPivotMember = CType(Me (r, MyColumn), PivotMember)
+                        If Not rowPivotMember.Member Is Nothing AndAlso
+                                rowPivotMember.Member.GetType Is GetType(Member) Then
+                            myAdomdMember = CType(rowPivotMember.Member, Member)
+                            If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
+                                myAdomdMembers.Add (myAdomdMember)
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+
+            If columnCount > 0 Then
+                For c = 0 To columnCount - 1
+                    If Not Me (MyRow, c) Is Nothing AndAlso
+                            Me (MyRow, c).GetType Is GetType(Member) Then
+                        myAdomdMember = CType(Me (MyRow, c), Member)
+                        myAdomdMembers.Add (myAdomdMember)
+                    ElseIf Not Me (MyRow, c) Is Nothing AndAlso
+                            Me (MyRow, c).GetType Is GetType(PivotMember) Then
+                        columnPivotMember = CType(Me (MyRow, c), PivotMember)
+                        If Not columnPivotMember.Member Is Nothing AndAlso
+                                columnPivotMember.Member.GetType Is GetType(Member) Then
+                            myAdomdMember = CType(columnPivotMember.Member, Member)
+                            If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
+                                myAdomdMembers.Add (myAdomdMember)
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+        Else
+            ' Without MyIncludeMeasure, measures are left out by level name. Only cells that hold
+            ' a Member directly are checked. Members wrapped in a PivotMember are added whatever
+            ' their level.
+            If rowCount > 0 Then
+                For r = 0 To rowCount - 1
+                    If Not Me (r, MyColumn) Is Nothing AndAlso
+                            Me (r, MyColumn).GetType Is GetType(Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                        ' This must match the level name the server reports for measures exactly.
+                        ' Any other spelling lets measures through.
+                        If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                            myAdomdMembers.Add (myAdomdMember)
+                        End If
+                    ElseIf Not Me (r, MyColumn) Is Nothing AndAlso
+                            Me (r, MyColumn).GetType Is GetType(PivotMember) Then
+                        rowPivotMember = CType(Me (r, MyColumn), PivotMember)
+                        If Not rowPivotMember.Member Is Nothing AndAlso
+                                rowPivotMember.Member.GetType Is GetType(Member) Then
+                            myAdomdMember = CType(rowPivotMember.Member, Member)
+                            If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
+                                myAdomdMembers.Add (myAdomdMember)
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+
+            If columnCount > 0 Then
+                For c = 0 To columnCount - 1
+                    If Not Me (MyRow, c) Is Nothing AndAlso
+                            Me (MyRow, c).GetType Is GetType(Member) Then
+                        myAdomdMember = CType(Me (MyRow, c), Member)
+                        If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                            myAdomdMembers.Add (myAdomdMember)
+                        End If
+                    ElseIf Not Me (MyRow, c) Is Nothing AndAlso
+                            Me (MyRow, c).GetType Is GetType(PivotMember) Then
+                        columnPivotMember = CType(Me (MyRow, c), PivotMember)
+                        If Not columnPivotMember.Member Is Nothing AndAlso
+                                columnPivotMember.Member.GetType Is GetType(Member) Then
+                            myAdomdMember = CType(columnPivotMember.Member, Member)
+                            If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
+                                myAdomdMembers.Add (myAdomdMember)
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+        End If
+
+        Return myAdomdMembers
+    End Function
+
+    ''' <summary>
+    ''' Column-only variant: it scans every row of MyColumn. It takes only cells holding a Member
+    ''' directly, so PivotMember cells are never collected here.
+    ''' </summary>
+    Private Function GetDrillDownElements_Column(ByVal MyColumn As Integer, Optional ByVal MyIncludeMeasure As Boolean = False) As AdomdMembers
+        Dim myAdomdMembers As AdomdMembers
+        Dim rowCount As Integer
+        Dim myAdomdMember As Member
+        Dim r As Integer
+
+        myAdomdMembers = New AdomdMembers
+
+        rowCount = Me.RowCount
+
+        If MyIncludeMeasure = True Then
+            If rowCount > 0 Then
+                For r = 0 To rowCount - 1
+                    If Not Me (r, MyColumn) Is Nothing Then
+                        If Me (r, MyColumn).GetType Is GetType(Member) Then
+                            myAdomdMember = CType(Me (r, MyColumn), Member)
+                            myAdomdMembers.Add (myAdomdMember)
+                        End If
+                    End If
+                Next
+            End If
+        Else
+            If rowCount > 0 Then
+                For r = 0 To rowCount - 1
+                    If Not Me (r, MyColumn) Is Nothing AndAlso
+                            Me (r, MyColumn).GetType Is GetType(Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                        ' This is the same measures filter as in GetDrillDownElements. With
+                        ' MyIncludeMeasure set to True, the filter is skipped.
+                        If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then
+                            myAdomdMembers.Add (myAdomdMember)
+                        End If
+                    End If
+                Next
+            End If
+        End If
+
+        Return myAdomdMembers
+    End Function
+
+    ''' <summary>
+    ''' Records a row index as showing parent data. The Contains check keeps each index at most
+    ''' once, so repeated calls for the same row are harmless.
+    ''' </summary>
+    Private Sub SetDataParentStyleForRow(ByVal MyIndex As Integer)
+        If Me.mvarDataParentStyleRows.Contains (MyIndex) = False Then
+            Me.mvarDataParentStyleRows.Add (MyIndex)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Column counterpart of SetDataParentStyleForRow. The column list likewise holds each index
+    ''' once.
+    ''' </summary>
+    Private Sub SetDataParentStyleForColumn(ByVal MyIndex As Integer)
+        If Me.mvarDataParentStyleCols.Contains (MyIndex) = False Then
+            Me.mvarDataParentStyleCols.Add (MyIndex)
+        End If
+    End Sub
+End Class

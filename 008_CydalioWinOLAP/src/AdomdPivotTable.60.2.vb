@@ -1,0 +1,276 @@
+Imports Cydalio.Olap.Data
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+
+    Private Sub OnMenuInternalCollapseSet(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim Query As String
+        Dim mCurrentMenu As ToolStripMenuItem
+        Dim mHierarchy As Cydalio.Connectors.Olap.Hierarchy
+        Dim mLevel As Cydalio.Connectors.Olap.Level
+        Dim mMember As Microsoft.AnalysisServices.AdomdClient.Member
+        Dim mPivotAxisIndex As PivotAxisIndex
+        Dim mPivotMember As PivotMember
+        Dim mCube As Cydalio.Connectors.Olap.Cube
+        Dim mParserHierarchy As Cydalio.OlapParser.ParserHierarchy
+
+        If MySender IsNot Nothing Then
+            ' The exact type is compared, so a subclass of ToolStripMenuItem is ignored silently.
+            If MySender.GetType Is GetType(ToolStripMenuItem) Then
+                mCurrentMenu = MySender
+            Else
+                Exit Sub
+            End If
+        Else
+            Exit Sub
+        End If
+
+        If mCurrentMenu Is Nothing Then
+            Exit Sub
+        End If
+
+        If mCurrentMenu.Tag Is Nothing Then
+            Exit Sub
+        End If
+
+        Query = ""
+        ' Only a Tag of exactly the AdomdClient Member type does anything. With any other Tag,
+        ' Query stays empty and no query runs.
+        If mCurrentMenu.Tag.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+
+            mMember = mCurrentMenu.Tag
+
+            ''Try Find Index on Columns
+            mPivotAxisIndex = GetTableAxisIndex(mMember)
+
+            ' A member that is on neither the column nor the row axis cannot be collapsed, so the
+            ' handler does nothing.
+            If mPivotAxisIndex = PivotAxisIndex.None Then
+                Exit Sub
+            End If
+
+            mCube = Me.Cube
+            mHierarchy = AdomdHelper.GetParentHeirarchy(mCube, mMember)
+
+            mParserHierarchy = Nothing
+
+            mCube = Me.Cube
+            mLevel = AdomdHelper.GetParentLevel(mCube, mMember)
+
+            If mLevel Is Nothing Then
+                Exit Sub
+            End If
+
+            If mLevel.Element Is Nothing Then
+                Exit Sub
+            End If
+
+            ' The path is the member's unique name plus ".Parent", so it names the parent member,
+            ' while the caption stays the clicked member's. For example, "[Date].[2020].[Q1]"
+            ' becomes "[Date].[2020].[Q1].Parent".
+            mPivotMember = New PivotMember(mMember.UniqueName & ".Parent", mMember.Caption, mPivotAxisIndex, mLevel.Element)
+
+            Select Case mPivotAxisIndex
+                Case PivotAxisIndex.Columns
+                    mParserHierarchy = DirectCast(ParserBuilder.Columns.Hierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
+                    ParserBuilder.Columns.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
+                    ParserBuilder.Columns.SetTableAxisVisibility(mPivotAxisIndex, False)
+                    ' The query is read only after the new object has been added to the axis, so
+                    ' that object is part of the expansion.
+                    Query = mvarParserBuilder.QueryExpand
+
+                Case PivotAxisIndex.Rows
+                    mParserHierarchy = DirectCast(ParserBuilder.Rows.Hierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
+                    ParserBuilder.Rows.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
+                    ParserBuilder.Rows.SetTableAxisVisibility(mPivotAxisIndex, False)
+                    Query = mvarParserBuilder.QueryExpand
+
+            End Select
+
+        End If
+
+        ' An empty query means no axis was updated, so the table is not queried again.
+        If String.IsNullOrEmpty(Query) Then
+            Exit Sub
+        Else
+            ExecuteQuery(Query, False)
+        End If
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Builds seven items in three groups divided by separators. Every item is tagged with the same
+    ''' cell, which its handler reads back.
+    ''' </summary>
+    Private Sub PrepareExceptionsMenus(ByRef MyParentMenu As ToolStripMenuItem, ByVal MyAdomdPivotCell As AdomdPivotCell)
+
+        Dim mNewMenu As ToolStripMenuItem
+
+        ' Each label shows the raw cell value, for example "Sales >= 100". A cell with no value
+        ' gives a label that ends with the operator.
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " >= " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxMoreClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " <= " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinMoreClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " > " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " < " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " = " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellEqualClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " <> " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellNotEqualClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " ... ", Nothing, AddressOf Me.ExceptionCellCustomClicked)
+        mNewMenu.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(mNewMenu)
+
+    End Sub
+
+    Private Sub ExceptionCellMaxMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim mAdomdPivotCell As AdomdPivotCell
+        Dim mParentMenu As ToolStripMenuItem
+        Dim mNewException As PivotException
+
+        If MySender IsNot Nothing Then
+            If MySender.GetType Is GetType(ToolStripMenuItem) Then
+
+                mParentMenu = MySender
+
+                If mParentMenu Is Nothing Then
+                    Exit Sub
+                End If
+
+                If mParentMenu.Tag Is Nothing Then
+                    Exit Sub
+                End If
+
+                If Not mParentMenu.Tag.GetType Is GetType(AdomdPivotCell) Then
+                    Exit Sub
+                End If
+
+                mAdomdPivotCell = mParentMenu.Tag
+            Else
+                Exit Sub
+            End If
+        Else
+            Exit Sub
+        End If
+
+        ' A cell with no measure has nowhere to store the rule, so nothing is added.
+        If mAdomdPivotCell.MyPivotCellsMeasure Is Nothing Then
+            Exit Sub
+        Else
+            mNewException = New PivotException(mAdomdPivotCell.MyPivotCellsMeasure.Name)
+            mNewException.Dimension = mAdomdPivotCell.MyPivotCellsMeasure.Dimension
+        End If
+
+        mNewException.Inverse = False
+        mNewException.Connector = PivotExceptionConnector.GreaterOrEqual
+        mNewException.CubeName = Me.CubeName
+        ' An alpha of 180 out of 255 keeps the green about 70% opaque, so the cell text still
+        ' shows through.
+        mNewException.BackColor = Color.FromArgb(180, Color.Green)
+        mNewException.ForeColor = Color.Black
+
+        If mAdomdPivotCell.Cell.FormattedValue IsNot Nothing Then
+            ' The rule takes the trimmed formatted value, not the raw value in the menu label. If
+            ' there is no formatted value, the rule keeps its default Value.
+            mNewException.Value = Trim(mAdomdPivotCell.Cell.FormattedValue)
+        End If
+
+        ' Each click adds one more rule, and nothing checks for an existing rule that matches.
+        mAdomdPivotCell.MyPivotCellsMeasure.Exceptions.Add(mNewException)
+
+        ' Layout is suspended while the rules are drawn, so the control re-lays out only once.
+        SuspendLayout()
+        DisplayExceptions(mAdomdPivotCell.MyPivotCellsMeasure, mNewException)
+        ResumeLayout()
+
+        ' Listeners are told to reload only the rules, not to run the query again.
+        OnPropertyChanged(Me, PivotTableEvents.ReloadExceptionsOnly, mAdomdPivotCell.MyPivotCellsMeasure)
+
+    End Sub
+
+    Private Sub ExceptionCellMinMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim mAdomdPivotCell As AdomdPivotCell
+        Dim mParentMenu As ToolStripMenuItem
+        Dim mNewException As PivotException
+
+        If MySender IsNot Nothing Then
+            If MySender.GetType Is GetType(ToolStripMenuItem) Then
+
+                mParentMenu = MySender
+
+                If mParentMenu Is Nothing Then
+                    Exit Sub
+                End If
+
+                If mParentMenu.Tag Is Nothing Then
+                    Exit Sub
+                End If
+
+                If Not mParentMenu.Tag.GetType Is GetType(AdomdPivotCell) Then
+                    Exit Sub
+                End If
+
+                mAdomdPivotCell = mParentMenu.Tag
+            Else
+                Exit Sub
+            End If
+        Else
+            Exit Sub
+        End If
+
+        If mAdomdPivotCell.MyPivotCellsMeasure Is Nothing Then
+            Exit Sub
+        Else
+            mNewException = New PivotException(mAdomdPivotCell.MyPivotCellsMeasure.Name)
+            mNewException.Dimension = mAdomdPivotCell.MyPivotCellsMeasure.Dimension
+
+        End If
+
+        mNewException.Inverse = False
+        ' This mirrors the at-least handler, with LessOrEqual and a red highlight.
+        mNewException.Connector = PivotExceptionConnector.LessOrEqual
+        mNewException.CubeName = Me.CubeName
+        mNewException.BackColor = Color.FromArgb(180, Color.Red)
+        mNewException.ForeColor = Color.Black
+
+        If mAdomdPivotCell.Cell.FormattedValue IsNot Nothing Then
+            mNewException.Value = Trim(mAdomdPivotCell.Cell.FormattedValue)
+        End If
+
+        mAdomdPivotCell.MyPivotCellsMeasure.Exceptions.Add(mNewException)
+
+        SuspendLayout()
+        DisplayExceptions(mAdomdPivotCell.MyPivotCellsMeasure, mNewException)
+        ResumeLayout()
+
+        OnPropertyChanged(Me, PivotTableEvents.ReloadExceptionsOnly, mAdomdPivotCell.MyPivotCellsMeasure)
+
+    End Sub
+
+End Class

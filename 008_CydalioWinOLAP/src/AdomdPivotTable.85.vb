@@ -1,0 +1,218 @@
+Imports System.Windows.Forms
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1Ribbon
+Imports Cydalio.Common
+Imports Cydalio.Olap.Data
+
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' Adds an exception rule for the clicked cell's measure with the And connector. The menu
+    ''' item's Tag must hold the cell.
+    ''' </summary>
+    Private Sub ExceptionCellEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim myCell As AdomdPivotCell
+        Dim myItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        ' The type must match exactly, so a subclass of ToolStripMenuItem is ignored rather than
+        ' cast.
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then
+            Return
+        End If
+
+        myItem = CType(MySender, ToolStripMenuItem)
+
+        Dim pe As PivotException
+
+        If myItem Is Nothing = False Then
+            If myItem.Tag Is Nothing Then
+                Return
+            End If
+
+            ' This is also an exact type match, so a Tag holding a subclass of AdomdPivotCell is
+            ' ignored.
+            If myItem.Tag.GetType() IsNot GetType(AdomdPivotCell) Then
+                Return
+            End If
+
+            myCell = CType(myItem.Tag, AdomdPivotCell)
+
+            If myCell.Measure Is Nothing = False Then
+                ' The measure's Tag must be a String or Nothing. Any other type makes CType throw
+                ' here.
+                pe = New PivotException(CType(myCell.Measure.Tag, String))
+                pe.MeasureName = myCell.Measure.Name
+                pe.GroupMembers = False
+                pe.ExceptionConnector = PivotExceptionConnector.And
+                pe.CubeName = Me.CubeName
+                ' Operator and value are left as empty strings. Only the cube, measure, member and
+                ' connector are filled in.
+                pe.ComparisonOperator = ""
+                pe.Value = ""
+                ' If the cell has no member, MemberName is never assigned.
+                If myCell.Cell.Member Is Nothing = False Then
+                    pe.MemberName = myCell.Cell.Member.UniqueName
+                End If
+                ' The exception joins the measure's list before DisplayExceptions runs.
+                myCell.Measure.Exceptions.Add(pe)
+                BeginUpdate()
+                DisplayExceptions(CType(myCell.Measure, PivotMeasure), pe)
+                EndUpdate()
+                ' Listeners are notified only after EndUpdate, once the grid shows the new
+                ' exception.
+                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.Measure)
+            End If
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' This matches the equal handler except that the connector is Or.
+    ''' </summary>
+    Private Sub ExceptionCellNotEqualClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim myCell As AdomdPivotCell
+        Dim myItem As ToolStripMenuItem
+
+        If sender Is Nothing Then
+            Return
+        End If
+
+        If sender.GetType() IsNot GetType(ToolStripMenuItem) Then
+            Return
+        End If
+
+        myItem = CType(sender, ToolStripMenuItem)
+
+        Dim pe As PivotException
+
+        If myItem Is Nothing = False Then
+            If myItem.Tag Is Nothing Then
+                Return
+            End If
+
+            If myItem.Tag.GetType() IsNot GetType(AdomdPivotCell) Then
+                Return
+            End If
+
+            myCell = CType(myItem.Tag, AdomdPivotCell)
+
+            If myCell.Measure Is Nothing = False Then
+                pe = New PivotException(CType(myCell.Measure.Tag, String))
+                pe.MeasureName = myCell.Measure.Name
+                pe.GroupMembers = False
+                pe.ExceptionConnector = PivotExceptionConnector.Or
+                pe.CubeName = Me.CubeName
+                pe.ComparisonOperator = ""
+                pe.Value = ""
+                If myCell.Cell.Member Is Nothing = False Then
+                    pe.MemberName = myCell.Cell.Member.UniqueName
+                End If
+                myCell.Measure.Exceptions.Add(pe)
+                BeginUpdate()
+                DisplayExceptions(CType(myCell.Measure, PivotMeasure), pe)
+                EndUpdate()
+                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.Measure)
+            End If
+        End If
+    End Sub
+
+    Private Sub ExceptionCellCustomClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim myCell As AdomdPivotCell
+        Dim myItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then
+            Return
+        End If
+
+        myItem = CType(MySender, ToolStripMenuItem)
+
+        If myItem Is Nothing = False Then
+            If myItem.Tag Is Nothing Then
+                Return
+            End If
+
+            If myItem.Tag.GetType() IsNot GetType(AdomdPivotCell) Then
+                Return
+            End If
+
+            myCell = CType(myItem.Tag, AdomdPivotCell)
+
+            If myCell.Measure Is Nothing = False Then
+                ' Passes the measure to the Rules action instead of building an exception here.
+                DoAction(PivotTableOperations.Rules, myCell.Measure)
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Builds seven items in four groups divided by separators. Every item's Tag is the same cell,
+    ''' so the handlers can read it back. Measure and Cell.Value must both be set, because their
+    ''' caption and value are read for every item's text. For example, caption Sales and value 120
+    ''' give "Sales &gt;= 120", "Sales &lt; 120" and "Sales ... ".
+    ''' </summary>
+    Private Sub PrepareIsolateCellMenus(ByRef MyParentMenu As ToolStripMenuItem, ByVal MyAdomdPivotCell As AdomdPivotCell)
+        Dim aTSMI As ToolStripMenuItem
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " >= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxMoreClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " <= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinMoreClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " > " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " < " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " = " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellEqualClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " <> " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellNotEqualClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " ... ", Nothing, New EventHandler(AddressOf IsolateCellCustomClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+
+    End Sub
+
+    Private Sub IsolateCellMaxMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub IsolateCellMinMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub IsolateCellMaxClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub IsolateCellMinClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub IsolateCellEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub IsolateCellNotEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+End Class

@@ -1,0 +1,172 @@
+Imports Cydalio.Common
+Imports Cydalio.Common.Strings
+Imports Cydalio.Common.Graph
+Imports Cydalio.Solutions
+Imports Cydalio.Olap.Data
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' Parse pivot graph 3D queries
+    ''' </summary>
+    ''' <param name="MyPivotQuery">Pivot query</param>
+    Protected Overrides Sub ParsePivotGraphs3D(ByVal MyPivotQuery As PivotQuery)
+        ' Any exception ends parsing silently; queries added before the failure stay registered.
+        Try
+            Dim XmlPivotGraphs3D As System.Xml.XmlNode = GetChildNodeByReportTag(MyPivotQuery, "PivotGraphs3D")
+            If XmlPivotGraphs3D Is Nothing Then Exit Sub
+            If XmlPivotGraphs3D.ChildNodes Is Nothing Then Exit Sub
+            If XmlPivotGraphs3D.ChildNodes.Count = 0 Then Exit Sub
+            For Each XmlPivotGraph3D As System.Xml.XmlNode In XmlPivotGraphs3D.ChildNodes
+                ' Only nodes named after the full type name of PivotGraph3D, with child elements,
+                ' are read. Other nodes are ignored.
+                If XmlPivotGraph3D.Name = GetType(PivotGraph3D).ToString AndAlso XmlPivotGraph3D.ChildNodes IsNot Nothing AndAlso XmlPivotGraph3D.ChildNodes.Count > 0 Then
+                    Dim myCaption As String = String.Empty
+                    Dim myUniqueName As String = String.Empty
+                    Dim myPanelID As String = String.Empty
+
+                    Dim XmlCaption As System.Xml.XmlElement = XmlPivotGraph3D.Item("Caption")
+                    If XmlCaption IsNot Nothing AndAlso Not String.IsNullOrEmpty(XmlCaption.InnerText) Then
+                        myCaption = XmlCaption.InnerText
+                    End If
+
+                    Dim XmlUniqueName As System.Xml.XmlElement = XmlPivotGraph3D.Item("UniqueName")
+                    If XmlUniqueName IsNot Nothing AndAlso Not String.IsNullOrEmpty(XmlUniqueName.InnerText) Then
+                        myUniqueName = XmlUniqueName.InnerText
+                    End If
+
+                    Dim XmlPanelID As System.Xml.XmlElement = XmlPivotGraph3D.Item("PanelID")
+                    If XmlPanelID IsNot Nothing AndAlso Not String.IsNullOrEmpty(XmlPanelID.InnerText) Then
+                        myPanelID = XmlPanelID.InnerText
+                    End If
+
+                    ' An entry missing any of caption, unique name or panel ID is skipped and
+                    ' never added.
+                    If String.IsNullOrEmpty(myCaption) Then Continue For
+                    If String.IsNullOrEmpty(myUniqueName) Then Continue For
+                    If String.IsNullOrEmpty(myPanelID) Then Continue For
+
+                    Dim MyPivotGraph3DQuery As New PivotGraph3DQuery
+                    MyPivotGraph3DQuery.Caption = myCaption
+                    MyPivotGraph3DQuery.UniqueName = myUniqueName
+                    MyPivotGraph3DQuery.PanelID = myPanelID
+
+                    ' The setting element is found by the full type name of PivotGraph3DSetting.
+                    ' If LoadSetting returns False, the query is still added, just without a
+                    ' setting.
+                    Dim XmlPivotGraph3DSetting As System.Xml.XmlElement = XmlPivotGraph3D.Item(GetType(PivotGraph3DSetting).ToString)
+                    If Not XmlPivotGraph3DSetting Is Nothing Then
+                        Dim MyPivotGraph3DSetting As New PivotGraph3DSetting
+                        If MyPivotGraph3DSetting.LoadSetting(XmlPivotGraph3DSetting) Then
+                            MyPivotGraph3DQuery.PivotGraph3DSetting = MyPivotGraph3DSetting
+                        End If
+                    End If
+
+                    MyBase.AddPivotGraph3DQuery(MyPivotGraph3DQuery)
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Display pivot graph 3ds
+    ''' </summary>
+    Private Sub DisplayPivotGraph3D()
+        If Me.PivotCubeCellset Is Nothing Then Exit Sub
+        If Me.PivotGraph3Ds.Count <= 0 Then Exit Sub
+        ' An exception in one graph stops the loop, so the graphs after it get no data.
+        Try
+            For Each MyPivotGraph3D As PivotGraph3D In Me.PivotGraph3Ds
+                MyPivotGraph3D.ChangeDefaults()
+                Dim uniqueNames As CVStrings = MyPivotGraph3D.Setting.DataFields
+                ' A graph with no data fields keeps whatever data it had before.
+                If uniqueNames IsNot Nothing AndAlso uniqueNames.Count > 0 Then
+                    Select Case uniqueNames.Count
+                        Case 1
+                            Dim measure As PivotMeasure = GetPivotMeasure(Me.PivotCubeCellset.PivotMeasures, uniqueNames(0))
+                            ' An unknown unique name falls back to the first measure of the
+                            ' cellset.
+                            If measure Is Nothing AndAlso Me.PivotCubeCellset.PivotMeasures.Count > 0 Then
+                                measure = Me.PivotCubeCellset.PivotMeasures(0)
+                            End If
+                            If measure IsNot Nothing Then
+                                Dim MyGraph3DData As PivotGraph3DData = GetPivotGraph3DData(measure)
+                                MyPivotGraph3D.SetData(MyGraph3DData)
+                                MyPivotGraph3D.CreateChartData()
+                            Else
+                                If Me.PivotCubeCellset.PivotMeasures.Count > 0 Then
+                                    Dim myGraph3DData As PivotGraph3DData = GetPivotGraph3DData(Me.PivotCubeCellset.PivotMeasures(0))
+                                    MyPivotGraph3D.SetData(myGraph3DData)
+                                    MyPivotGraph3D.CreateChartData()
+                                End If
+                            End If
+                        ' Names that do not resolve are dropped, and the rest keep the order of
+                        ' DataFields. For example, with three names of which one is unknown, the
+                        ' graph gets two measures.
+                        Case Is > 1
+                            Dim PivotMeasures As New PivotMeasures
+                            For Each uniqueName As String In uniqueNames
+                                Dim MyPivotMeasure As PivotMeasure = GetPivotMeasure(Me.PivotCubeCellset.PivotMeasures, uniqueName)
+                                If Not MyPivotMeasure Is Nothing Then PivotMeasures.Add(MyPivotMeasure)
+                            Next
+                            If PivotMeasures.Count > 0 Then
+                                Dim MyGraph3DData As PivotGraph3DData = GetPivotGraph3DData(PivotMeasures)
+                                MyPivotGraph3D.SetData(MyGraph3DData)
+                                MyPivotGraph3D.CreateChartData()
+                            Else
+                                ' If no name resolves, the first measure of the cellset is used
+                                ' alone.
+                                If Me.PivotCubeCellset.PivotMeasures.Count > 0 Then
+                                    PivotMeasures.Add(Me.PivotCubeCellset.PivotMeasures(0))
+                                    Dim MyGraph3DData As PivotGraph3DData = GetPivotGraph3DData(PivotMeasures)
+                                    MyPivotGraph3D.SetData(MyGraph3DData)
+                                    MyPivotGraph3D.CreateChartData()
+                                End If
+                            End If
+                    End Select
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Get pivot graph by final chart setting and pivot measure
+    ''' </summary>
+    ''' <param name="MyPivotGraphSetting">Pivot graph setting</param>
+    ''' <param name="MyPivotMeasure">Pivot measure</param>
+    ''' <returns>Pivot graph</returns>
+    Public Overrides Function GetPivotGraph3D(ByVal MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyPivotMeasure As PivotMeasure) As PivotGraph3D
+        ' On any failure Nothing is returned, including when MyPivotMeasure is Nothing.
+        Try
+            Dim ResultPivotGraph3D As PivotGraph3D
+            Dim MyAdomdPivotGraph3D As New AdomdPivotGraph3D(Me)
+
+            ' Set pivot graph setting
+            MyAdomdPivotGraph3D.LoadSetting(MyPivotGraphSetting)
+
+            ' Set measures of graph
+            Dim uniqueNames As New CVStrings
+            uniqueNames.Add(MyPivotMeasure.UniqueName)
+            ' The measure list is keyed by the full type name of PivotMeasures with String
+            ' elements, and holds exactly one unique name.
+            MyAdomdPivotGraph3D.DataSource(GetType(Cydalio.Olap.Data.PivotMeasures).ToString, GetType(String)) = uniqueNames
+
+
+            ' Attach data for pivot graph
+            Dim MyPivotGraph3DData As PivotGraph3DData = GetPivotGraph3DData(MyPivotMeasure)
+            MyAdomdPivotGraph3D.SetData(MyPivotGraph3DData)
+
+            ' The graph is only added after its data is attached, so a failure earlier leaves
+            ' PivotGraph3Ds unchanged. Once added, DisplayPivotGraph3D refreshes it with the other
+            ' graphs.
+            Me.PivotGraph3Ds.Add(MyAdomdPivotGraph3D)
+            ResultPivotGraph3D = MyAdomdPivotGraph3D
+            Return ResultPivotGraph3D
+
+        Catch ex As Exception
+        End Try
+        Return Nothing
+    End Function
+
+
+End Class

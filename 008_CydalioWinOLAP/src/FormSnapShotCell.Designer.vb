@@ -1,0 +1,129 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class FormSnapShotCell
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.StatusBar = New C1.Win.C1Ribbon.C1StatusBar
+        Me.ButtonHelp = New C1.Win.C1Ribbon.RibbonButton
+        Me.ButtonOK = New C1.Win.C1Ribbon.RibbonButton
+        Me.RibbonSeparator1 = New C1.Win.C1Ribbon.RibbonSeparator
+        Me.ButtonCancel = New C1.Win.C1Ribbon.RibbonButton
+        Me.C1InputPanel1 = New C1.Win.C1InputPanel.C1InputPanel
+        Me.InputGroupHeader1 = New C1.Win.C1InputPanel.InputGroupHeader
+        Me.NBDefaultValue = New C1.Win.C1InputPanel.InputNumericBox
+        Me.InputGroupHeader2 = New C1.Win.C1InputPanel.InputGroupHeader
+        Me.NBCurrentValue = New C1.Win.C1InputPanel.InputNumericBox
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.C1InputPanel1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'StatusBar
+        '
+        Me.StatusBar.LeftPaneItems.Add(Me.ButtonHelp)
+        Me.StatusBar.Location = New System.Drawing.Point(0, 246)
+        Me.StatusBar.Name = "StatusBar"
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonOK)
+        Me.StatusBar.RightPaneItems.Add(Me.RibbonSeparator1)
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonCancel)
+        Me.StatusBar.Size = New System.Drawing.Size(292, 23)
+        Me.StatusBar.Text = "StatusStrip1"
+        '
+        'ButtonHelp
+        '
+        Me.ButtonHelp.Name = "ButtonHelp"
+        Me.ButtonHelp.Text = "Help"
+        '
+        'ButtonOK
+        '
+        Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.Text = "Accept"
+        '
+        'RibbonSeparator1
+        '
+        Me.RibbonSeparator1.Name = "RibbonSeparator1"
+        '
+        'ButtonCancel
+        '
+        Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.Text = "Cancel"
+        '
+        'C1InputPanel1
+        '
+        Me.C1InputPanel1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.C1InputPanel1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.C1InputPanel1.Items.Add(Me.InputGroupHeader1)
+        Me.C1InputPanel1.Items.Add(Me.NBDefaultValue)
+        Me.C1InputPanel1.Items.Add(Me.InputGroupHeader2)
+        Me.C1InputPanel1.Items.Add(Me.NBCurrentValue)
+        Me.C1InputPanel1.Location = New System.Drawing.Point(0, 0)
+        Me.C1InputPanel1.Name = "C1InputPanel1"
+        Me.C1InputPanel1.Size = New System.Drawing.Size(292, 246)
+        Me.C1InputPanel1.TabIndex = 1
+        '
+        'InputGroupHeader1
+        '
+        Me.InputGroupHeader1.Name = "InputGroupHeader1"
+        Me.InputGroupHeader1.Text = "Default Value"
+        '
+        'NBDefaultValue
+        '
+        Me.NBDefaultValue.Name = "NBDefaultValue"
+        Me.NBDefaultValue.ReadOnly = True
+        Me.NBDefaultValue.Width = 200
+        '
+        'InputGroupHeader2
+        '
+        Me.InputGroupHeader2.Name = "InputGroupHeader2"
+        Me.InputGroupHeader2.Text = "Current Value"
+        '
+        'NBCurrentValue
+        '
+        Me.NBCurrentValue.Name = "NBCurrentValue"
+        Me.NBCurrentValue.Width = 200
+        '
+        'FormSnapShotCell
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(292, 269)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.C1InputPanel1)
+        Me.Controls.Add(Me.StatusBar)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.Name = "FormSnapShotCell"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "SnapShot Cell"
+        Me.VisualStyleHolder = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.C1InputPanel1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents StatusBar As C1.Win.C1Ribbon.C1StatusBar
+    Friend WithEvents ButtonHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ButtonOK As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ButtonCancel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents C1InputPanel1 As C1.Win.C1InputPanel.C1InputPanel
+    Friend WithEvents InputGroupHeader1 As C1.Win.C1InputPanel.InputGroupHeader
+    Friend WithEvents NBDefaultValue As C1.Win.C1InputPanel.InputNumericBox
+    Friend WithEvents InputGroupHeader2 As C1.Win.C1InputPanel.InputGroupHeader
+    Friend WithEvents NBCurrentValue As C1.Win.C1InputPanel.InputNumericBox
+End Class

@@ -1,0 +1,34 @@
+Partial Class DialogCubeConnection
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal MySender As Object, ByVal e As KeyEventArgs)
+        Dim k As Keys = e.KeyCode
+
+        If k = Keys.Enter Then
+
+            ' Enter confirms only while OK is enabled, so the keyboard cannot get past what
+            ' disables the button.
+            If Not ButtonOK.Enabled Then
+
+                Exit Sub
+
+            End If
+
+            ' Click handlers receive Nothing as sender here.
+            ButtonOK_Click(Nothing, EventArgs.Empty)
+
+        ElseIf k = Keys.Escape Then
+
+            ButtonCancel_Click(Nothing, EventArgs.Empty)
+
+        ElseIf k = Keys.F1 Then
+
+            ButtonHelp_Click(Nothing, EventArgs.Empty)
+
+        End If
+
+    End Sub
+
+
+End Class

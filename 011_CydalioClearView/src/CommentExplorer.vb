@@ -1,0 +1,209 @@
+Imports System.IO
+Imports System.Reflection
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Document
+Imports Cydalio.OlapServer.OlapEngine
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Connection.UI
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.CElement
+Imports Cydalio.Win.Controls.CRichTextBox
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.OLAP.Source
+
+Partial Public Class CommentExplorer
+    Inherits C1.Win.C1Command.C1DockingTabPage
+
+    Private WithEvents MenuPaste As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents MenuSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents MenuBackColor As System.Windows.Forms.ToolStripMenuItem
+
+    ''' <summary>
+    ''' Builds the panel for the given caller. InitializeComponent must run first because both menu
+    ''' setups use controls it creates.
+    ''' </summary>
+    Public Sub New(ByRef MyCaller As IPowerPanel)
+
+        Me.InitializeComponent()
+        Me.mvarCaller = MyCaller
+        Me.PreparePowerMenus()
+        Me.PrepareMenus()
+        ' The comment file name starts empty and is not set anywhere in this class.
+        Me.mvarCommentFile = ""
+        AddHandler Me.rtbComments.MouseDown, AddressOf Me.OnRTBCommentsMouseDown
+        AddHandler Me.rtbComments.MouseUp, AddressOf Me.OnRTBCommentsMouseUp
+    End Sub
+
+    ''' <summary>
+    ''' Sets the panel background from the caller's colour scheme. A scheme value not listed here
+    ''' leaves the current background unchanged.
+    ''' </summary>
+    Friend Sub InitialiseColorSchema()
+
+        ' mvarCaller must be set, so this only works after the constructor has stored the caller.
+        Select Case Me.mvarCaller.ColorSchema
+            Case ColorSchemaEnum.Original
+                Me.pnlComments.BackColor = SystemColors.Window
+            Case ColorSchemaEnum.Green
+                Me.pnlComments.BackColor = Color.Honeydew
+            Case ColorSchemaEnum.Pink
+                Me.pnlComments.BackColor = Color.LavenderBlush
+            Case ColorSchemaEnum.Blue
+                Me.pnlComments.BackColor = Color.AliceBlue
+            Case ColorSchemaEnum.Theme
+                Me.pnlComments.BackColor = Theme.TextBoxBackColor
+
+            Case ColorSchemaEnum.TRS
+                Me.pnlComments.BackColor = Color.WhiteSmoke
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Loads each toolbar and menu icon from the assembly's embedded resources, using the
+    ''' "PowerPanels." resource prefix.
+    ''' </summary>
+    Private Sub PrepareMenus()
+
+        ' Any exception, such as a resource that cannot be found or read, is reported and ends the
+        ' setup there. Menu items added before the failure stay in place.
+        Try
+            Me.cmbFonts.ComboStyle = Cydalio.Win.Controls.ComboStyleEnum.Fonts
+            Dim MyAssembly As Assembly
+
+            MyAssembly = Assembly.GetExecutingAssembly
+            Dim MyS As Stream
+            Dim MyIcon As Icon
+
+            '... Prepare Bold Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Bold.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnBold, MyIcon)
+            MyS.Close()
+
+            ' The same icon is shared by the toolbar button and its matching context menu entry.
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuBoldString))
+            Me.contextmenuRTB.Items.Add(New ToolStripSeparator())
+
+            CType(Me.contextmenuRTB.Items(0), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.B), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(0), ToolStripMenuItem), MyIcon)
+
+            ' ... Prepare Italic Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Italic.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnItalic, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuItalicString))
+            CType(Me.contextmenuRTB.Items(2), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.I), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(2), ToolStripMenuItem), MyIcon)
+
+            '... Prepare Underline Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Underline.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnUnderline, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuUnderlineString))
+            CType(Me.contextmenuRTB.Items(4), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.U), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(4), ToolStripMenuItem), MyIcon)
+
+            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+            '... Prepare Font Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Font.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnFonts, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.FontString & "..."))
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(6), ToolStripMenuItem), MyIcon)
+
+            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+            '... Prepare Left Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Left.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnLeft, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuLeftString))
+            CType(Me.contextmenuRTB.Items(8), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.L), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(8), ToolStripMenuItem), MyIcon)
+
+            '... Prepare Centre Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Centre.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnCenter, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuCentreString))
+            CType(Me.contextmenuRTB.Items(9), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.E), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(9), ToolStripMenuItem), MyIcon)
+
+            '... Prepare Right Menu
+
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Right.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnRight, MyIcon)
+            MyS.Close()
+            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuRightString))
+            CType(Me.contextmenuRTB.Items(10), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.R), Keys)
+            PrepareMenuItem(CType(Me.contextmenuRTB.Items(10), ToolStripMenuItem), MyIcon)
+
+            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+
+            ' MenuBackColor, MenuPaste and MenuSelectAll are kept in WithEvents fields, so
+            ' handlers can be attached to them by name.
+            Me.MenuBackColor = New System.Windows.Forms.ToolStripMenuItem(My.Resources.MenuBackColorString)
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.BackColor.ico")
+            MyIcon = New Icon(MyS)
+            Me.btnBackColor.Image = MyIcon.ToBitmap()
+            MyIcon.Dispose()
+            MyS.Close()
+            PrepareMenuItem(Me.MenuBackColor, MyIcon)
+            Me.contextmenuRTB.Items.Add(MenuBackColor)
+
+            Me.MenuPaste = New ToolStripMenuItem(My.Resources.MenuPasteString)
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Paste.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnPaste, MyIcon)
+            MyS.Close()
+
+            Me.contextmenuRTB.Items.Add(Me.MenuPaste)
+
+            Me.MenuSelectAll = New ToolStripMenuItem(My.Resources.MenuSelectAllString)
+            MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Select.ico")
+            MyIcon = New Icon(MyS)
+            PrepareToolButton(Me.btnSelectAll, MyIcon)
+            MyS.Close()
+
+            Me.contextmenuRTB.Items.Add(Me.MenuSelectAll)
+
+            MyIcon.Dispose()
+        Catch ex As Exception
+
+            PublishError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the comments of the given document in the editor.
+    ''' </summary>
+    Friend Sub ShowComments(MyItem As IBaseDocument)
+
+        ' The box is cleared first, so a failed load leaves it empty instead of showing the
+        ' previous document's comment.
+        Me.rtbComments.Text = ""
+        Try
+            Me.CommentRtf = ShowItemComments(MyItem)
+        Catch ex As Exception
+
+            ' A load failure is swallowed here and the editor is left empty.
+            Me.rtbComments.Text = ""
+        End Try
+        ' IsChanged is reset only when the loaded comment has text. An empty comment or a failed
+        ' load leaves the flag as it was.
+        If Not String.IsNullOrEmpty(Me.rtbComments.Text) Then
+            Me.IsChanged = False
+        End If
+    End Sub
+End Class

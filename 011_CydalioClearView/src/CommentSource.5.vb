@@ -1,0 +1,4 @@
+Partial Public Class CommentSource
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,208 @@
+Imports Cydalio.OLAPServer
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Exceptions
+Imports Cydalio.Resources
+Imports C1.Win.C1Command
+Imports Cydalio.Connectors
+Imports System.Xml.Serialization
+
+Partial Public Class DataOlapReport
+    Inherits ListView
+    Implements Common.ISuperToolTip
+    Implements Common.IColorSchema
+    Implements Common.IImageList
+
+
+
+    ''' <summary>
+    ''' The menu is rebuilt on every press and only shown on release. InitialiseControlState must
+    ''' run first, or PopupMenu is Nothing here.
+    ''' </summary>
+    Private Sub DataOlapReport_MouseDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim item As ListViewItem
+        '
+        'Store Nothing until an item is found under the mouse
+        '
+        mvarSelectedListMember = Nothing
+        '
+        'Clear previous commands
+        '
+        PopupMenu.Items.Clear()
+        ' Each early exit leaves the menu empty, so MouseUp shows nothing.
+        If Me.Items Is Nothing Then Exit Sub
+        If Me.Items.Count <= 0 Then Exit Sub
+        '
+        'Find the item at that location
+        '
+        item = GetItemAt(e.X, e.Y)
+        If item Is Nothing Then Exit Sub
+        If item.Tag Is Nothing Then Exit Sub
+        '
+        'Item under mouse, so add menus appropiate to this item
+        '
+        If Not (Orientation = DataOlapReportEnum.FilterData) Then
+            Select Case True
+                ' Types are compared exactly, so a subclass of these types adds no commands.
+                Case item.Tag.GetType Is GetType(Hierarchy)
+                    PrepareSelectedHierarchyMenus(CType(item.Tag, Hierarchy))
+                Case item.Tag.GetType Is GetType(Member)
+                    PrepareSelectedOlapMemberMenus(CType(item.Tag, Member))
+                Case item.Tag.GetType Is GetType(Level)
+                    PrepareSelectedLevelMenus(CType(item.Tag, Level))
+                Case item.Tag.GetType Is GetType(CVMember)
+                    PrepareSelectedMemberMenus(CType(item.Tag, CVMember))
+                Case item.Tag.GetType Is GetType(CVRangeMember)
+                    PrepareSelectedRangeMemberMenus(CType(item.Tag, CVRangeMember))
+                Case item.Tag.GetType Is GetType(CVTimeMember)
+                    PrepareSelectedTimeMemberMenus(CType(item.Tag, CVTimeMember))
+            End Select
+        End If
+        '
+        'Prepare and show menu
+        '
+        If PopupMenu.Items.Count > 0 Then
+            ' Set only when type-specific commands were added; otherwise it stays Nothing.
+            mvarSelectedListMember = item
+            PopupMenu.Items.Add(New ToolStripSeparator)
+        End If
+        '
+        'Add all the remaining commands
+        '
+        SelectAll.Enabled = (Me.Items.Count > 1)
+        RemoveMemberMenu.Enabled = (Me.Items.Count > 0)
+        ' Shifting is offered only where a neighbour exists on that side.
+        ShiftLeft.Enabled = (item.Index > 0 AndAlso Me.Items.Count > 1)
+        ShiftRight.Enabled = (item.Index < Me.Items.Count - 1 AndAlso Me.Items.Count > 1)
+
+        PopupMenu.Items.Add(RemoveMemberMenu)
+        PopupMenu.Items.Add(SelectAll)
+        PopupMenu.Items.Add(New ToolStripSeparator)
+        PopupMenu.Items.Add(ShiftLeft)
+        PopupMenu.Items.Add(ShiftRight)
+    End Sub
+    Private Sub DataOlapReport_MouseUp(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim pos As Point
+        Dim ShowMenu As Boolean
+
+        ' A right click shows a menu only if MouseDown filled it.
+        ShowMenu = (e.Button = Windows.Forms.MouseButtons.Right) AndAlso (PopupMenu.Items.Count > 0)
+        If Not ShowMenu Then Exit Sub
+        '
+        'Show the already populated menu
+        '
+        pos = New Point(e.X, e.Y)
+        PopupMenu.Show(Me.PointToScreen(pos))
+    End Sub
+    Private Sub DataOlapReport_Resize(ByVal MySender As Object, ByVal e As EventArgs)
+        ' Columns.Item(0) throws when there are no columns; that case is ignored.
+        Try
+            Const RIGHT_EDGE As Integer = 5
+            ' Keeps the column 5 pixels narrower than the control, e.g. width 200 gives 195.
+            Me.Columns.Item(0).Width = Me.Width - RIGHT_EDGE
+        Catch ex As Exception
+        End Try
+    End Sub
+    Private Sub InsertItem(ByVal MySource As ListViewItem, ByVal MyDestination As ListViewItem)
+        Dim mi As ListViewItem
+        Dim LevelNext As IBaseObject
+        Dim ToIndex As Integer
+        Dim FromIndex As Integer
+        Dim MyListViewDestination As ListView
+        Dim LevelCurrent As IBaseObject
+        Dim LevelItem As IBaseObject
+        Dim TempItems() As ListViewItem
+        Dim Count As Integer
+        Dim ItemCurrent As ListViewItem
+        Dim I As Integer
+
+        ' A ListViewItem can sit in only one list, so a clone is inserted and the original removed
+        ' afterwards.
+        mi = CType(MySource.Clone, ListViewItem)
+        LevelCurrent = CType(MySource.Tag, IBaseObject)
+        LevelNext = CType(MyDestination.Tag, IBaseObject)
+        MyListViewDestination = MySource.ListView
+        ToIndex = MyDestination.Index
+        FromIndex = MySource.Index
+        '
+        'Implement the move
+        '
+        If MySource.Index > MyDestination.Index Then
+            ToIndex = MyDestination.Index
+        Else
+            ToIndex = MyDestination.Index + 1
+        End If
+        MyDestination.ListView.Items.Insert(ToIndex, mi)
+        MyListViewDestination.Items.Remove(MySource)
+
+        ' The destination index here is read after the source was removed.
+        If FromIndex < MyDestination.Index AndAlso LevelCurrent.UniqueName <> LevelNext.UniqueName Then
+            '
+            'Remove all items of the moved object then re-add them in the new order
+            '
+            ReDim TempItems(MyListViewDestination.Items.Count)
+            Count = 0
+            For Each ItemCurrent In MyListViewDestination.Items
+                ' Every item's Tag must be an IBaseObject, or this cast throws.
+                LevelItem = CType(ItemCurrent.Tag, IBaseObject)
+                ' Other items sharing the moved object's name, but not the new clone, are moved to
+                ' the end in their current order.
+                If LevelItem.UniqueName = LevelCurrent.UniqueName AndAlso ItemCurrent.GetHashCode <> mi.GetHashCode Then
+                    TempItems(Count) = ItemCurrent
+                    Count += 1
+                End If
+            Next
+            For I = 0 To Count - 1
+                MyListViewDestination.Items.Remove(TempItems(I))
+                MyListViewDestination.Items.Add(TempItems(I))
+            Next
+        End If
+
+        ' mvarOwner must be set before any move, or this throws.
+        mvarOwner.UpdateData(True)
+    End Sub
+    Friend Sub InitialiseControlState()
+        '
+        'Save reference to listview menues
+        '
+        If PopupMenu Is Nothing Then
+            PopupMenu = New ContextMenuStrip
+            PopupMenu.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
+        End If
+
+        If SelectAll Is Nothing Then SelectAll = New ToolStripMenuItem("Select All")
+        If ShiftLeft Is Nothing Then ShiftLeft = New ToolStripMenuItem(ShiftLeftMenuItem)
+        If ShiftRight Is Nothing Then ShiftRight = New ToolStripMenuItem(ShiftRightMenuItem)
+        If RemoveMemberMenu Is Nothing Then RemoveMemberMenu = New ToolStripMenuItem(RemoveMenuItem)
+    End Sub
+    Public Sub AdjustColorSchema() Implements IColorSchema.AdjustColorSchema
+        ' An unlisted scheme leaves the current colours unchanged.
+        Select Case DefaultColorScheme
+            Case ColorSchemaEnum.Yellow
+                Me.ForeColor = YellowForeColor
+                Me.BackColor = DataOlapReportBackGround
+
+            Case ColorSchemaEnum.Blue
+                Me.BackColor = DataOlapReportAlternateBackGround
+                Me.ForeColor = BlueForeColor
+
+            Case ColorSchemaEnum.Black
+                Me.ForeColor = Color.FromArgb(128, 128, 128)
+                Me.BackColor = ToolBarBackGround
+
+            Case ColorSchemaEnum.Grey
+                Me.BackColor = DataOlapReportBackGround
+                Me.ForeColor = GreyForeColor
+
+            Case ColorSchemaEnum.Green
+                Me.BackColor = DataOlapReportAlternateBackGround
+                Me.ForeColor = GreenForeColor
+
+            Case ColorSchemaEnum.Silver
+                Me.ForeColor = Color.FromArgb(128, 128, 128)
+                Me.BackColor = ToolBarBackGround
+
+        End Select
+    End Sub
+End Class

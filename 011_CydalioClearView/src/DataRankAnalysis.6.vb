@@ -1,0 +1,227 @@
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Exceptions
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Data.Classification
+Imports Cydalio.Data.Classification.Descriptive
+Imports Cydalio.DBServer
+Imports Cydalio.OlapParser
+
+Partial Public Class DataRankAnalysis
+  Inherits ListView
+  Implements ISuperToolTip
+  Implements IColorSchema
+  Implements ILicense
+
+#Region " Methods "
+
+  ''' <summary>
+  ''' Any scheme not listed leaves the current colours unchanged. Black and Silver set the same
+  ''' grey background and dark grey grid lines.
+  ''' </summary>
+  Public Sub AdjustColorSchema() Implements Common.IColorSchema.AdjustColorSchema
+    Select Case Me.ColorSchema
+      Case ColorSchemaEnum.Green
+        Me.BackColor = System.Drawing.Color.Honeydew
+        Me.GridLineColor = System.Drawing.Color.DarkSeaGreen
+      Case ColorSchemaEnum.Blue
+        Me.GridLineColor = System.Drawing.Color.SteelBlue
+        Me.BackColor = System.Drawing.Color.LightSteelBlue
+      Case ColorSchemaEnum.Black
+        Me.BackColor = System.Drawing.Color.FromArgb(128, 128, 128)
+        Me.GridLineColor = System.Drawing.Color.DarkGray
+      Case ColorSchemaEnum.Lime
+        Me.GridLineColor = System.Drawing.Color.DarkSeaGreen
+        Me.BackColor = System.Drawing.Color.PaleGreen
+      Case ColorSchemaEnum.Aqua
+        Me.GridLineColor = System.Drawing.Color.SteelBlue
+        Me.BackColor = System.Drawing.Color.LightCyan
+      Case ColorSchemaEnum.Silver
+        Me.BackColor = System.Drawing.Color.FromArgb(128, 128, 128)
+        Me.GridLineColor = System.Drawing.Color.DarkGray
+    End Select
+  End Sub
+
+  ''' <summary>
+  ''' Nothing is added when the parser object or its OlapObject is missing. Types are matched
+  ''' exactly with GetType Is, so a subclass of any listed type matches no case and adds nothing.
+  ''' Every item added starts checked.
+  ''' </summary>
+  Private Sub AddParserObject(ByVal MyParserObject As ParserObject)
+    Dim MyHierarchy As Hierarchy
+    If MyParserObject Is Nothing Then
+      Exit Sub
+    End If
+    If MyParserObject.OlapObject Is Nothing Then
+      Exit Sub
+    End If
+    Dim ItemCount As Integer = Me.Items.Count
+    Select Case True
+      Case MyParserObject.OlapObject.GetType Is GetType(Hierarchy)
+        Dim HierarchyItem As New ListViewItem
+        MyHierarchy = CType(MyParserObject.OlapObject, Hierarchy)
+        ' Unlike the other kinds, a hierarchy item's Tag is a new CVMember built from the
+        ' hierarchy, not the hierarchy itself. Code that reads Tag must expect this.
+        Dim MemberSet As New CVMember(MyHierarchy)
+        Select Case MyHierarchy.HierarchyOrigin
+          Case HierarchyOriginEnum.UserHierarchy
+            HierarchyItem.ImageIndex = 57
+          Case HierarchyOriginEnum.AttributeHierarchy
+            HierarchyItem.ImageIndex = 55
+          Case HierarchyOriginEnum.ParentChildHierarchy
+            HierarchyItem.ImageIndex = 56
+          Case Else
+            HierarchyItem.ImageIndex = 58
+        End Select
+        HierarchyItem.Text = CType(MyParserObject.OlapObject, Hierarchy).Caption
+        HierarchyItem.Tag = MemberSet
+        HierarchyItem.Checked = True
+        Me.Items.Add(HierarchyItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(Level)
+        Dim LevelItem As New ListViewItem
+        ' The image index is the level number itself, so a level numbered 3 shows image 3.
+        LevelItem.ImageIndex = CInt(CType(MyParserObject.OlapObject, Level).LevelNumber)
+        LevelItem.Text = CType(MyParserObject.OlapObject, Level).Caption
+        LevelItem.Tag = CType(MyParserObject.OlapObject, Level)
+        LevelItem.Checked = True
+        Me.Items.Add(LevelItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(Member)
+        Dim MemberItem As New ListViewItem
+        MemberItem.ImageIndex = 82
+        MemberItem.Text = CType(MyParserObject.OlapObject, Member).Caption
+        MemberItem.Tag = MyParserObject.OlapObject
+        MemberItem.Checked = True
+        Me.Items.Add(MemberItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(Measure)
+        Dim MeasureItem As New ListViewItem
+        MeasureItem.ImageIndex = 77
+        MeasureItem.Text = CType(MyParserObject.OlapObject, Measure).Caption
+        MeasureItem.Tag = MyParserObject.OlapObject
+        MeasureItem.Checked = True
+        Me.Items.Add(MeasureItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(CVMember)
+        Dim CVMemberItem As New ListViewItem
+        CVMemberItem.ImageIndex = 84
+        CVMemberItem.Text = CType(MyParserObject.OlapObject, CVMember).Caption
+        CVMemberItem.Tag = MyParserObject.OlapObject
+        CVMemberItem.Checked = True
+        Me.Items.Add(CVMemberItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(CVRangeMember)
+        Dim CVRangeMemberItem As New ListViewItem
+        CVRangeMemberItem.ImageIndex = 89
+        CVRangeMemberItem.Text = CType(MyParserObject.OlapObject, CVRangeMember).Caption
+        CVRangeMemberItem.Tag = MyParserObject.OlapObject
+        CVRangeMemberItem.Checked = True
+        Me.Items.Add(CVRangeMemberItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(CVTimeMember)
+        Dim CVTimeMemberItem As New ListViewItem
+        ' Time members share image 84 with CVMember and calculated members.
+        CVTimeMemberItem.ImageIndex = 84
+        CVTimeMemberItem.Text = CType(MyParserObject.OlapObject, CVTimeMember).Caption
+        CVTimeMemberItem.Tag = MyParserObject.OlapObject
+        CVTimeMemberItem.Checked = True
+        Me.Items.Add(CVTimeMemberItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(CalculatedMember)
+        Dim CalculatedMemberItem As New ListViewItem
+        CalculatedMemberItem.ImageIndex = 84
+        ' Calculated members and sets show their Name, while every other kind shows its Caption.
+        CalculatedMemberItem.Text = CType(MyParserObject.OlapObject, CalculatedMember).Name
+        CalculatedMemberItem.Tag = MyParserObject.OlapObject
+        CalculatedMemberItem.Checked = True
+        Me.Items.Add(CalculatedMemberItem)
+      Case MyParserObject.OlapObject.GetType Is GetType(CalculatedSet)
+        Dim CalculatedSetItem As New ListViewItem
+        CalculatedSetItem.ImageIndex = 90
+        CalculatedSetItem.Text = CType(MyParserObject.OlapObject, CalculatedSet).Name
+        CalculatedSetItem.Tag = MyParserObject.OlapObject
+        CalculatedSetItem.Checked = True
+        Me.Items.Add(CalculatedSetItem)
+    End Select
+  End Sub
+
+#End Region
+
+#Region " Properties "
+
+#Region " ISuperToolTip "
+
+  Public Property ShowToolTips() As Boolean Implements Common.ISuperToolTip.ShowToolTips
+    Get
+      Dim MyForm As Form
+      Dim MyInterface As Type
+      Dim Supported As Boolean
+      ' FindForm returns Nothing while the control is not yet on a form, so the setting then
+      ' falls back to False.
+      MyForm = CType(Me.FindForm, Form)
+      If MyForm Is Nothing = False Then
+        ' The interface is looked up by its full type name. The form's own ShowToolTips is used
+        ' only when the form implements ISuperToolTip.
+        MyInterface = MyForm.GetType.GetInterface(GetType(ISuperToolTip).ToString)
+        Supported = (MyInterface Is Nothing = False)
+      Else
+        Supported = False
+      End If
+      If Supported = True Then
+        Return CType(MyForm, ISuperToolTip).ShowToolTips
+      Else
+        Return False
+      End If
+    End Get
+    Set(ByVal value As Boolean)
+
+    End Set
+  End Property
+
+  Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements Common.ISuperToolTip.C1SuperTooltip
+    Get
+      Dim MyForm As Form
+      Dim MyInterface As Type
+      Dim Supported As Boolean
+      ' As with ShowToolTips, the tooltip component comes from the host form. It is Nothing when
+      ' there is no form or the form lacks ISuperToolTip.
+      MyForm = CType(Me.FindForm, Form)
+      If MyForm Is Nothing = False Then
+        MyInterface = MyForm.GetType.GetInterface(GetType(ISuperToolTip).ToString)
+        Supported = (MyInterface Is Nothing = False)
+      Else
+        Supported = False
+      End If
+      If Supported = True Then
+        Return CType(MyForm, ISuperToolTip).C1SuperTooltip
+      Else
+        Return Nothing
+      End If
+    End Get
+  End Property
+
+#End Region
+
+#Region " ILicense "
+
+  Public ReadOnly Property License() As LicenseEnum Implements ILicense.License
+    Get
+      Dim MyForm As Form
+      Dim MyInterface As Type
+      Dim Supported As Boolean
+      ' When there is no host form, or the form does not implement ILicense, the licence falls
+      ' back to Academic.
+      MyForm = CType(Me.FindForm, Form)
+      If MyForm Is Nothing = False Then
+        MyInterface = MyForm.GetType.GetInterface(GetType(ILicense).ToString)
+        Supported = (MyInterface Is Nothing = False)
+      Else
+        Supported = False
+      End If
+      If Supported = True Then
+        Return CType(MyForm, ILicense).License
+      Else
+        Return LicenseEnum.Academic
+      End If
+    End Get
+  End Property
+
+#End Region
+
+#End Region
+
+End Class

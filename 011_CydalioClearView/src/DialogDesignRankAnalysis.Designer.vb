@@ -1,0 +1,561 @@
+Partial Class DialogDesignRankAnalysis
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.StatusBar = New C1.Win.C1Ribbon.C1StatusBar
+        Me.ButtonOK = New C1.Win.C1Ribbon.RibbonButton
+        Me.ButtonCancel = New C1.Win.C1Ribbon.RibbonButton
+        Me.RibbonSeparator1 = New C1.Win.C1Ribbon.RibbonSeparator
+        Me.ButtonHelp = New C1.Win.C1Ribbon.RibbonButton
+        Me.CommandDockRight = New C1.Win.C1Command.C1CommandDock
+        Me.TabLeft = New C1.Win.C1Command.C1DockingTab
+        Me.SPCubeDimensions = New C1.Win.C1Command.C1DockingTabPage
+        Me.TabCubeObjects = New Cydalio.Win.Controls.CPTabControl
+        Me.PageDimensions = New Cydalio.Win.Controls.CPTabPage
+        Me.PageMeasures = New Cydalio.Win.Controls.CPTabPage
+        Me.PageSets = New Cydalio.Win.Controls.CPTabPage
+        Me.MainPanel = New Cydalio.Win.Controls.SmartPanelGrouper
+        Me.SPVData = New Cydalio.Win.Controls.SmartPanelViewer
+        Me.SPRowData = New Cydalio.Win.Controls.SmartPanel
+        Me.HeaderMembersData = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.SPMeasureData = New Cydalio.Win.Controls.SmartPanel
+        Me.HeaderMeasureData = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.SPFilterData = New Cydalio.Win.Controls.SmartPanel
+        Me.HeaderFilterData = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.SPVTimeMembers = New Cydalio.Win.Controls.SmartPanelViewer
+        Me.SPStartMemberData = New Cydalio.Win.Controls.SmartPanel
+        Me.HeaderStartTime = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.SPEndMemberData = New Cydalio.Win.Controls.SmartPanel
+        Me.HeaderEndTime = New Cydalio.Win.Controls.CPHeader(Me.components)
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.CommandDockRight, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.CommandDockRight.SuspendLayout()
+        CType(Me.TabLeft, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabLeft.SuspendLayout()
+        Me.SPCubeDimensions.SuspendLayout()
+        CType(Me.MainPanel, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.MainPanel.SuspendLayout()
+        CType(Me.SPVData, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SPVData.SuspendLayout()
+        CType(Me.SPVTimeMembers, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SPVTimeMembers.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'StatusBar
+        '
+        Me.StatusBar.LeftPaneItems.Add(Me.ButtonHelp)
+        Me.StatusBar.Location = New System.Drawing.Point(0, 546)
+        Me.StatusBar.Name = "StatusBar"
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonOK)
+        Me.StatusBar.RightPaneItems.Add(Me.RibbonSeparator1)
+        Me.StatusBar.RightPaneItems.Add(Me.ButtonCancel)
+        Me.StatusBar.Size = New System.Drawing.Size(792, 23)
+        Me.StatusBar.Text = "StatusStrip1"
+        '
+        'ButtonHelp
+        '
+        Me.ButtonHelp.Name = "ButtonHelp"
+        Me.ButtonHelp.Text = "Help"
+        '
+        'ButtonOK
+        '
+        Me.ButtonOK.Enabled = False
+        Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.Text = "Accept"
+        '
+        'RibbonSeparator1
+        '
+        Me.RibbonSeparator1.Name = "RibbonSeparator1"
+        '
+        'ButtonCancel
+        '
+        Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.Text = "Cancel"
+        '
+        'CommandDockRight
+        '
+        Me.CommandDockRight.Controls.Add(Me.TabLeft)
+        Me.CommandDockRight.Dock = System.Windows.Forms.DockStyle.Left
+        Me.CommandDockRight.Id = 4
+        Me.CommandDockRight.Location = New System.Drawing.Point(0, 0)
+        Me.CommandDockRight.Name = "CommandDockRight"
+        Me.CommandDockRight.Size = New System.Drawing.Size(200, 546)
+        '
+        'TabLeft
+        '
+        Me.TabLeft.Alignment = System.Windows.Forms.TabAlignment.Bottom
+        Me.TabLeft.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.TabLeft.CanAutoHide = True
+        Me.TabLeft.CanCloseTabs = True
+        Me.TabLeft.CanMoveTabs = True
+        Me.TabLeft.Controls.Add(Me.SPCubeDimensions)
+        Me.TabLeft.Location = New System.Drawing.Point(0, 0)
+        Me.TabLeft.Name = "TabLeft"
+        Me.TabLeft.ShowSingleTab = False
+        Me.TabLeft.Size = New System.Drawing.Size(200, 546)
+        Me.TabLeft.TabIndex = 3
+        Me.TabLeft.TabSizeMode = CType(1, C1.Win.C1Command.TabSizeModeEnum)
+        Me.TabLeft.TabsSpacing = 5
+        Me.TabLeft.TabStyle = CType(7, C1.Win.C1Command.TabStyleEnum)
+        Me.TabLeft.VisualStyle = CType(4, C1.Win.C1Command.VisualStyle)
+        '
+        'SPCubeDimensions
+        '
+        Me.SPCubeDimensions.Controls.Add(Me.TabCubeObjects)
+        Me.SPCubeDimensions.Location = New System.Drawing.Point(0, 0)
+        Me.SPCubeDimensions.Name = "SPCubeDimensions"
+        Me.SPCubeDimensions.Size = New System.Drawing.Size(197, 545)
+        Me.SPCubeDimensions.TabIndex = 0
+        Me.SPCubeDimensions.Text = "Cube Objects"
+        '
+        'TabCubeObjects
+        '
+        Me.TabCubeObjects.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.TabCubeObjects.BoldSelectedPage = True
+        Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.TabCubeObjects.ContentMarginBottom = 0
+        Me.TabCubeObjects.ContentMarginLeft = 0
+        Me.TabCubeObjects.ContentMarginRight = 0
+        Me.TabCubeObjects.ContentMarginTop = 0
+        Me.TabCubeObjects.Controls.Add(Me.PageDimensions)
+        Me.TabCubeObjects.Controls.Add(Me.PageMeasures)
+        Me.TabCubeObjects.Controls.Add(Me.PageSets)
+        Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TabCubeObjects.DrawBorder = False
+        Me.TabCubeObjects.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.TabCubeObjects.FocusRectangle = True
+        Me.TabCubeObjects.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.TabCubeObjects.HighlightBorderColor = System.Drawing.Color.FromArgb(49, 106, 197)
+        Me.TabCubeObjects.HighlightColor = System.Drawing.Color.White
+        Me.TabCubeObjects.HotTrackColor = System.Drawing.Color.FromArgb(59, 135, 255)
+        Me.TabCubeObjects.HotTrackEnabled = False
+        Me.TabCubeObjects.ImageList = Nothing
+        Me.TabCubeObjects.Location = New System.Drawing.Point(0, 0)
+        Me.TabCubeObjects.MenuColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.TabCubeObjects.Name = "TabCubeObjects"
+        Me.TabCubeObjects.RoundedCorners = False
+        Me.TabCubeObjects.ScrollButtons = True
+        Me.TabCubeObjects.ScrollOffset = 0
+        Me.TabCubeObjects.SelectedPage = Me.PageDimensions
+        Me.TabCubeObjects.ShowToolTips = True
+        Me.TabCubeObjects.Size = New System.Drawing.Size(197, 545)
+        Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Tabs
+        Me.TabCubeObjects.TabAreaBackColor = System.Drawing.Color.FromArgb(236, 239, 242)
+        Me.TabCubeObjects.TabBackColor = System.Drawing.Color.White
+        Me.TabCubeObjects.TabForeColor = System.Drawing.Color.Black
+        Me.TabCubeObjects.TabIndex = 0
+        Me.TabCubeObjects.TabLook = Cydalio.Win.Controls.TabLookEnum.Outlook
+        Me.TabCubeObjects.TextAlignment = System.Drawing.StringAlignment.Near
+        Me.TabCubeObjects.TextColor = System.Drawing.Color.FromArgb(0, 0, 0)
+        Me.TabCubeObjects.TextHotColor = System.Drawing.Color.FromArgb(0, 0, 0)
+        '
+        'PageDimensions
+        '
+        Me.PageDimensions.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.PageDimensions.BorderColor = System.Drawing.Color.Transparent
+        Me.PageDimensions.ButtonColor = System.Drawing.Color.Transparent
+        Me.PageDimensions.ButtonIcon = Nothing
+        Me.PageDimensions.ButtonRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
+        Me.PageDimensions.Icon = Nothing
+        Me.PageDimensions.IconSelected = Nothing
+        Me.PageDimensions.Location = New System.Drawing.Point(0, 0)
+        Me.PageDimensions.Name = "PageDimensions"
+        Me.PageDimensions.Selected = True
+        Me.PageDimensions.Size = New System.Drawing.Size(195, 474)
+        Me.PageDimensions.SmallIcon = Nothing
+        Me.PageDimensions.TabIndex = 2
+        Me.PageDimensions.Text = "Dimensions"
+        Me.PageDimensions.ToolTipText = ""
+        '
+        'PageMeasures
+        '
+        Me.PageMeasures.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.PageMeasures.BorderColor = System.Drawing.Color.Transparent
+        Me.PageMeasures.ButtonColor = System.Drawing.Color.Transparent
+        Me.PageMeasures.ButtonIcon = Nothing
+        Me.PageMeasures.ButtonRectangle = New System.Drawing.Rectangle(1, 498, 195, 23)
+        Me.PageMeasures.Icon = Nothing
+        Me.PageMeasures.IconSelected = Nothing
+        Me.PageMeasures.Location = New System.Drawing.Point(0, 0)
+        Me.PageMeasures.Name = "PageMeasures"
+        Me.PageMeasures.Selected = False
+        Me.PageMeasures.Size = New System.Drawing.Size(195, 474)
+        Me.PageMeasures.SmallIcon = Nothing
+        Me.PageMeasures.TabIndex = 0
+        Me.PageMeasures.Text = "Measures"
+        Me.PageMeasures.ToolTipText = ""
+        '
+        'PageSets
+        '
+        Me.PageSets.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.PageSets.BorderColor = System.Drawing.Color.Transparent
+        Me.PageSets.ButtonColor = System.Drawing.Color.Transparent
+        Me.PageSets.ButtonIcon = Nothing
+        Me.PageSets.ButtonRectangle = New System.Drawing.Rectangle(1, 521, 195, 23)
+        Me.PageSets.Icon = Nothing
+        Me.PageSets.IconSelected = Nothing
+        Me.PageSets.Location = New System.Drawing.Point(0, 0)
+        Me.PageSets.Name = "PageSets"
+        Me.PageSets.Selected = False
+        Me.PageSets.Size = New System.Drawing.Size(195, 474)
+        Me.PageSets.SmallIcon = Nothing
+        Me.PageSets.TabIndex = 1
+        Me.PageSets.Text = "Sets"
+        Me.PageSets.ToolTipText = ""
+        '
+        'MainPanel
+        '
+        Me.MainPanel.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.MainPanel.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.MainPanel.ContentMarginBottom = 0
+        Me.MainPanel.ContentMarginLeft = 0
+        Me.MainPanel.ContentMarginRight = 0
+        Me.MainPanel.ContentMarginTop = 0
+        Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.MainPanel.DrawBorder = False
+        Me.MainPanel.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.MainPanel.Location = New System.Drawing.Point(200, 0)
+        Me.MainPanel.Name = "MainPanel"
+        Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
+        Me.MainPanel.ShowSplitters = False
+        Me.MainPanel.Size = New System.Drawing.Size(592, 546)
+        Me.MainPanel.SmartPanelViewers.Add(Me.SPVData)
+        Me.MainPanel.SmartPanelViewers.Add(Me.SPVTimeMembers)
+        Me.MainPanel.Spacing = 4
+        Me.MainPanel.TabIndex = 2
+        '
+        'SPVData
+        '
+        Me.SPVData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPVData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPVData.ContentMarginBottom = 0
+        Me.SPVData.ContentMarginLeft = 0
+        Me.SPVData.ContentMarginRight = 0
+        Me.SPVData.ContentMarginTop = 0
+        Me.SPVData.DrawBorder = False
+        Me.SPVData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPVData.Id = "_0DC82DD-FC14-4505-8D8B-975A8FD9E38"
+        Me.SPVData.Index = 0
+        Me.SPVData.Location = New System.Drawing.Point(0, 0)
+        Me.SPVData.Name = "SPVData"
+        Me.SPVData.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
+        Me.SPVData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVData.ShowSplitters = False
+        Me.SPVData.Size = New System.Drawing.Size(592, 271)
+        Me.SPVData.SmartPanelGrouper = Me.MainPanel
+        Me.SPVData.SmartPanels.Add(Me.SPRowData)
+        Me.SPVData.SmartPanels.Add(Me.SPMeasureData)
+        Me.SPVData.SmartPanels.Add(Me.SPFilterData)
+        Me.SPVData.Spacing = 4
+        Me.SPVData.TabIndex = 0
+        '
+        'SPRowData
+        '
+        Me.SPRowData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPRowData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPRowData.ContentMarginBottom = 0
+        Me.SPRowData.ContentMarginLeft = 0
+        Me.SPRowData.ContentMarginRight = 0
+        Me.SPRowData.ContentMarginTop = 0
+        Me.SPRowData.CPHeaders.Add(Me.HeaderMembersData)
+        Me.SPRowData.DrawBorder = False
+        Me.SPRowData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPRowData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
+        Me.SPRowData.HeaderVisible = True
+        Me.SPRowData.Index = 0
+        Me.SPRowData.Location = New System.Drawing.Point(0, 0)
+        Me.SPRowData.Name = "SPRowData"
+        Me.SPRowData.NoDataText = ""
+        Me.SPRowData.PanelId = "_75220FA-3628-4537-B79F-929A5FAFF79"
+        Me.SPRowData.Percentage = New Decimal(New Integer() {3339, 0, 0, 131072})
+        Me.SPRowData.Resizable = True
+        Me.SPRowData.ShowSplitter = False
+        Me.SPRowData.Size = New System.Drawing.Size(195, 271)
+        Me.SPRowData.SmartPanelViewer = Me.SPVData
+        Me.SPRowData.TabIndex = 0
+        '
+        'HeaderMembersData
+        '
+        Me.HeaderMembersData.BackColorFrom = System.Drawing.Color.Transparent
+        Me.HeaderMembersData.BackColorTo = System.Drawing.Color.Transparent
+        Me.HeaderMembersData.Bounds = New System.Drawing.Rectangle(0, 0, 195, 21)
+        Me.HeaderMembersData.Description = ""
+        Me.HeaderMembersData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.HeaderMembersData.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.HeaderMembersData.Icon = Nothing
+        Me.HeaderMembersData.Image = Nothing
+        Me.HeaderMembersData.IsCollapsible = True
+        Me.HeaderMembersData.Level = 0
+        Me.HeaderMembersData.ShowCloseButton = False
+        Me.HeaderMembersData.ShowMenuButton = False
+        Me.HeaderMembersData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
+        Me.HeaderMembersData.SuperToolTip = Nothing
+        Me.HeaderMembersData.Text = "Members data"
+        Me.HeaderMembersData.ToolTipText = ""
+        '
+        'SPMeasureData
+        '
+        Me.SPMeasureData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPMeasureData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPMeasureData.ContentMarginBottom = 0
+        Me.SPMeasureData.ContentMarginLeft = 0
+        Me.SPMeasureData.ContentMarginRight = 0
+        Me.SPMeasureData.ContentMarginTop = 0
+        Me.SPMeasureData.CPHeaders.Add(Me.HeaderMeasureData)
+        Me.SPMeasureData.DrawBorder = False
+        Me.SPMeasureData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPMeasureData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
+        Me.SPMeasureData.HeaderVisible = True
+        Me.SPMeasureData.Index = 0
+        Me.SPMeasureData.Location = New System.Drawing.Point(199, 0)
+        Me.SPMeasureData.Name = "SPMeasureData"
+        Me.SPMeasureData.NoDataText = ""
+        Me.SPMeasureData.PanelId = "_E18F9F7-094F-4A24-8505-66DFBCD9675"
+        Me.SPMeasureData.Percentage = New Decimal(New Integer() {3339, 0, 0, 131072})
+        Me.SPMeasureData.Resizable = True
+        Me.SPMeasureData.ShowSplitter = False
+        Me.SPMeasureData.Size = New System.Drawing.Size(195, 271)
+        Me.SPMeasureData.SmartPanelViewer = Me.SPVData
+        Me.SPMeasureData.TabIndex = 2
+        '
+        'HeaderMeasureData
+        '
+        Me.HeaderMeasureData.BackColorFrom = System.Drawing.Color.Transparent
+        Me.HeaderMeasureData.BackColorTo = System.Drawing.Color.Transparent
+        Me.HeaderMeasureData.Bounds = New System.Drawing.Rectangle(0, 0, 195, 21)
+        Me.HeaderMeasureData.Description = ""
+        Me.HeaderMeasureData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.HeaderMeasureData.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.HeaderMeasureData.Icon = Nothing
+        Me.HeaderMeasureData.Image = Nothing
+        Me.HeaderMeasureData.IsCollapsible = True
+        Me.HeaderMeasureData.Level = 0
+        Me.HeaderMeasureData.ShowCloseButton = False
+        Me.HeaderMeasureData.ShowMenuButton = False
+        Me.HeaderMeasureData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
+        Me.HeaderMeasureData.SuperToolTip = Nothing
+        Me.HeaderMeasureData.Text = "Measure data"
+        Me.HeaderMeasureData.ToolTipText = ""
+        '
+        'SPFilterData
+        '
+        Me.SPFilterData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPFilterData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPFilterData.ContentMarginBottom = 0
+        Me.SPFilterData.ContentMarginLeft = 0
+        Me.SPFilterData.ContentMarginRight = 0
+        Me.SPFilterData.ContentMarginTop = 0
+        Me.SPFilterData.CPHeaders.Add(Me.HeaderFilterData)
+        Me.SPFilterData.DrawBorder = False
+        Me.SPFilterData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPFilterData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
+        Me.SPFilterData.HeaderVisible = True
+        Me.SPFilterData.Index = 0
+        Me.SPFilterData.Location = New System.Drawing.Point(398, 0)
+        Me.SPFilterData.Name = "SPFilterData"
+        Me.SPFilterData.NoDataText = ""
+        Me.SPFilterData.PanelId = "_47FC2BA-A0F0-4116-BE7E-4A32634B30A"
+        Me.SPFilterData.Percentage = New Decimal(New Integer() {3322, 0, 0, 131072})
+        Me.SPFilterData.Resizable = True
+        Me.SPFilterData.ShowSplitter = False
+        Me.SPFilterData.Size = New System.Drawing.Size(194, 271)
+        Me.SPFilterData.SmartPanelViewer = Me.SPVData
+        Me.SPFilterData.TabIndex = 4
+        '
+        'HeaderFilterData
+        '
+        Me.HeaderFilterData.BackColorFrom = System.Drawing.Color.Transparent
+        Me.HeaderFilterData.BackColorTo = System.Drawing.Color.Transparent
+        Me.HeaderFilterData.Bounds = New System.Drawing.Rectangle(0, 0, 194, 21)
+        Me.HeaderFilterData.Description = ""
+        Me.HeaderFilterData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.HeaderFilterData.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.HeaderFilterData.Icon = Nothing
+        Me.HeaderFilterData.Image = Nothing
+        Me.HeaderFilterData.IsCollapsible = True
+        Me.HeaderFilterData.Level = 0
+        Me.HeaderFilterData.ShowCloseButton = False
+        Me.HeaderFilterData.ShowMenuButton = False
+        Me.HeaderFilterData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
+        Me.HeaderFilterData.SuperToolTip = Nothing
+        Me.HeaderFilterData.Text = "Filter data"
+        Me.HeaderFilterData.ToolTipText = ""
+        '
+        'SPVTimeMembers
+        '
+        Me.SPVTimeMembers.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPVTimeMembers.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPVTimeMembers.ContentMarginBottom = 0
+        Me.SPVTimeMembers.ContentMarginLeft = 0
+        Me.SPVTimeMembers.ContentMarginRight = 0
+        Me.SPVTimeMembers.ContentMarginTop = 0
+        Me.SPVTimeMembers.DrawBorder = False
+        Me.SPVTimeMembers.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPVTimeMembers.Id = "_F9B8FC1-B58E-44EC-A10A-D275E63E2A6"
+        Me.SPVTimeMembers.Index = 0
+        Me.SPVTimeMembers.Location = New System.Drawing.Point(0, 275)
+        Me.SPVTimeMembers.Name = "SPVTimeMembers"
+        Me.SPVTimeMembers.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
+        Me.SPVTimeMembers.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVTimeMembers.ShowSplitters = False
+        Me.SPVTimeMembers.Size = New System.Drawing.Size(592, 271)
+        Me.SPVTimeMembers.SmartPanelGrouper = Me.MainPanel
+        Me.SPVTimeMembers.SmartPanels.Add(Me.SPStartMemberData)
+        Me.SPVTimeMembers.SmartPanels.Add(Me.SPEndMemberData)
+        Me.SPVTimeMembers.Spacing = 4
+        Me.SPVTimeMembers.TabIndex = 2
+        Me.SPVTimeMembers.Text = "SmartPanelViewer2"
+        '
+        'SPStartMemberData
+        '
+        Me.SPStartMemberData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPStartMemberData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPStartMemberData.ContentMarginBottom = 0
+        Me.SPStartMemberData.ContentMarginLeft = 0
+        Me.SPStartMemberData.ContentMarginRight = 0
+        Me.SPStartMemberData.ContentMarginTop = 0
+        Me.SPStartMemberData.CPHeaders.Add(Me.HeaderStartTime)
+        Me.SPStartMemberData.DrawBorder = False
+        Me.SPStartMemberData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPStartMemberData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
+        Me.SPStartMemberData.HeaderVisible = True
+        Me.SPStartMemberData.Index = 0
+        Me.SPStartMemberData.Location = New System.Drawing.Point(0, 0)
+        Me.SPStartMemberData.Name = "SPStartMemberData"
+        Me.SPStartMemberData.NoDataText = ""
+        Me.SPStartMemberData.PanelId = "_B4BCC03-AD90-458D-8251-7B02985C30E"
+        Me.SPStartMemberData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPStartMemberData.Resizable = True
+        Me.SPStartMemberData.ShowSplitter = False
+        Me.SPStartMemberData.Size = New System.Drawing.Size(294, 271)
+        Me.SPStartMemberData.SmartPanelViewer = Me.SPVTimeMembers
+        Me.SPStartMemberData.TabIndex = 0
+        '
+        'HeaderStartTime
+        '
+        Me.HeaderStartTime.BackColorFrom = System.Drawing.Color.Transparent
+        Me.HeaderStartTime.BackColorTo = System.Drawing.Color.Transparent
+        Me.HeaderStartTime.Bounds = New System.Drawing.Rectangle(0, 0, 294, 21)
+        Me.HeaderStartTime.Description = ""
+        Me.HeaderStartTime.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.HeaderStartTime.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.HeaderStartTime.Icon = Nothing
+        Me.HeaderStartTime.Image = Nothing
+        Me.HeaderStartTime.IsCollapsible = True
+        Me.HeaderStartTime.Level = 0
+        Me.HeaderStartTime.ShowCloseButton = False
+        Me.HeaderStartTime.ShowMenuButton = False
+        Me.HeaderStartTime.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
+        Me.HeaderStartTime.SuperToolTip = Nothing
+        Me.HeaderStartTime.Text = "Start Time"
+        Me.HeaderStartTime.ToolTipText = ""
+        '
+        'SPEndMemberData
+        '
+        Me.SPEndMemberData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
+        Me.SPEndMemberData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
+        Me.SPEndMemberData.ContentMarginBottom = 0
+        Me.SPEndMemberData.ContentMarginLeft = 0
+        Me.SPEndMemberData.ContentMarginRight = 0
+        Me.SPEndMemberData.ContentMarginTop = 0
+        Me.SPEndMemberData.CPHeaders.Add(Me.HeaderEndTime)
+        Me.SPEndMemberData.DrawBorder = False
+        Me.SPEndMemberData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPEndMemberData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
+        Me.SPEndMemberData.HeaderVisible = True
+        Me.SPEndMemberData.Index = 0
+        Me.SPEndMemberData.Location = New System.Drawing.Point(298, 0)
+        Me.SPEndMemberData.Name = "SPEndMemberData"
+        Me.SPEndMemberData.NoDataText = ""
+        Me.SPEndMemberData.PanelId = "_AE612A8-B907-4618-9365-37B690EFDCE"
+        Me.SPEndMemberData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPEndMemberData.Resizable = True
+        Me.SPEndMemberData.ShowSplitter = False
+        Me.SPEndMemberData.Size = New System.Drawing.Size(294, 271)
+        Me.SPEndMemberData.SmartPanelViewer = Me.SPVTimeMembers
+        Me.SPEndMemberData.TabIndex = 2
+        '
+        'HeaderEndTime
+        '
+        Me.HeaderEndTime.BackColorFrom = System.Drawing.Color.Transparent
+        Me.HeaderEndTime.BackColorTo = System.Drawing.Color.Transparent
+        Me.HeaderEndTime.Bounds = New System.Drawing.Rectangle(0, 0, 294, 21)
+        Me.HeaderEndTime.Description = ""
+        Me.HeaderEndTime.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
+        Me.HeaderEndTime.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.HeaderEndTime.Icon = Nothing
+        Me.HeaderEndTime.Image = Nothing
+        Me.HeaderEndTime.IsCollapsible = True
+        Me.HeaderEndTime.Level = 0
+        Me.HeaderEndTime.ShowCloseButton = False
+        Me.HeaderEndTime.ShowMenuButton = False
+        Me.HeaderEndTime.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
+        Me.HeaderEndTime.SuperToolTip = Nothing
+        Me.HeaderEndTime.Text = "End Time"
+        Me.HeaderEndTime.ToolTipText = ""
+        '
+        'DialogDesignRankAnalysis
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(792, 569)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.MainPanel)
+        Me.Controls.Add(Me.CommandDockRight)
+        Me.Controls.Add(Me.StatusBar)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
+        Me.Name = "DialogDesignRankAnalysis"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Design Rank and Trend Analysis"
+        Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+        CType(Me.StatusBar, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.CommandDockRight, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.CommandDockRight.ResumeLayout(False)
+        CType(Me.TabLeft, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabLeft.ResumeLayout(False)
+        Me.SPCubeDimensions.ResumeLayout(False)
+        CType(Me.MainPanel, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.MainPanel.ResumeLayout(False)
+        CType(Me.SPVData, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SPVData.ResumeLayout(False)
+        CType(Me.SPVTimeMembers, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.SPVTimeMembers.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents StatusBar As C1.Win.C1Ribbon.C1StatusBar
+    Friend WithEvents ButtonOK As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ButtonCancel As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RibbonSeparator1 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents ButtonHelp As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents CommandDockRight As C1.Win.C1Command.C1CommandDock
+    Friend WithEvents TabLeft As C1.Win.C1Command.C1DockingTab
+    Friend WithEvents SPCubeDimensions As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents TabCubeObjects As Cydalio.Win.Controls.CPTabControl
+    Friend WithEvents PageDimensions As Cydalio.Win.Controls.CPTabPage
+    Friend WithEvents PageMeasures As Cydalio.Win.Controls.CPTabPage
+    Friend WithEvents PageSets As Cydalio.Win.Controls.CPTabPage
+    Friend WithEvents MainPanel As Cydalio.Win.Controls.SmartPanelGrouper
+    Friend WithEvents SPVData As Cydalio.Win.Controls.SmartPanelViewer
+    Friend WithEvents SPRowData As Cydalio.Win.Controls.SmartPanel
+    Friend WithEvents HeaderMembersData As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents SPMeasureData As Cydalio.Win.Controls.SmartPanel
+    Friend WithEvents HeaderMeasureData As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents SPFilterData As Cydalio.Win.Controls.SmartPanel
+    Friend WithEvents HeaderFilterData As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents SPVTimeMembers As Cydalio.Win.Controls.SmartPanelViewer
+    Friend WithEvents SPStartMemberData As Cydalio.Win.Controls.SmartPanel
+    Friend WithEvents HeaderStartTime As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents SPEndMemberData As Cydalio.Win.Controls.SmartPanel
+    Friend WithEvents HeaderEndTime As Cydalio.Win.Controls.CPHeader
+
+End Class

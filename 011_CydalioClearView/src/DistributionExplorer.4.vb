@@ -1,0 +1,262 @@
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP
+Imports C1.Win.C1Input
+Imports Cydalio.Common
+
+Partial Public Class DistributionExplorer
+  Inherits C1.Win.C1Command.C1DockingTabPage
+  Implements Common.IColorSchema
+
+#Region "Distributions"
+
+  Friend Sub PrepareRangeAnalysisGrid()
+    Dim __Intervals As Integer
+
+    __Intervals = 3
+
+    ' The empty Catch ends the fill silently on any error and leaves the grid as far as it got.
+    Try
+
+      ' Clears styles left from an earlier fill. The Else branch below adds them again under the
+      ' same names.
+      If Me.RangeAnalysisFlexGrid.Styles("FixedRowHeaderStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("FixedRowHeaderStyle")
+      If Me.RangeAnalysisFlexGrid.Styles("FixedColumnHeaderStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("FixedColumnHeaderStyle")
+      If Me.RangeAnalysisFlexGrid.Styles("DataStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("DataStyle")
+      If Me.RangeAnalysisFlexGrid.Styles("SSubtotal0") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("SSubtotal0")
+      If Me.RangeAnalysisFlexGrid.Styles("SSubtotal1") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("SSubtotal1")
+      If Me.RangeAnalysisFlexGrid.Styles("NumStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("NumStyle")
+
+      Me.InitializeStyles()
+
+      Me.PrepareGridStyles(Me)
+      Me.SetStyles(Me.RangeAnalysisFlexGrid)
+
+      Dim __DistributionAnalysis As IDistributionAnalysis
+
+      __DistributionAnalysis = Me.DistributionAnalysis
+      ' Nothing is filled when there is no analysis, no range, or only zero values. The styles
+      ' have already been reset at this point.
+      If __DistributionAnalysis Is Nothing Then Return
+
+      If __DistributionAnalysis.Ranges Is Nothing Then Return
+      If __DistributionAnalysis.Ranges.Count <= 0 Then Return
+      If __DistributionAnalysis.AllZero Then Return
+
+      Dim __HeaderStyle As CellStyle = Nothing
+      Dim __DataStyle As CellStyle = Nothing
+      Dim __SubtotalStyle As CellStyle = Nothing
+      Dim __NumStyle As CellStyle = Nothing
+      Dim __Range As DistributionRange = Nothing
+      Dim __DistributionCell As DistributionCell
+
+      Dim __FlexGrid As C1.Win.C1FlexGrid.C1FlexGrid
+      __FlexGrid = Me.RangeAnalysisFlexGrid
+      Me.PrepareGrid(__FlexGrid)
+
+      Dim __PivotTable As PivotTable
+      __PivotTable = Me.PivotTable
+      ' With a pivot table the styles are only looked up by name and never created here, so they
+      ' must exist after PrepareData.
+      If Not __PivotTable Is Nothing Then
+        Me.PrepareData(__PivotTable)
+        __HeaderStyle = Me.RangeAnalysisFlexGrid.Styles("FixedColumnHeaderStyle")
+        __DataStyle = Me.RangeAnalysisFlexGrid.Styles("DataStyle")
+        __SubtotalStyle = Me.RangeAnalysisFlexGrid.Styles("SSubtotal0")
+        __NumStyle = Me.RangeAnalysisFlexGrid.Styles("NumStyle")
+      Else
+        __HeaderStyle = Me.RangeAnalysisFlexGrid.Styles.Add("FixedColumnHeaderStyle")
+        __HeaderStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
+        __HeaderStyle.BackColor = Color.FromArgb(234, 239, 247)
+        __HeaderStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
+        __HeaderStyle.TextAlign = TextAlignEnum.CenterCenter
+        __HeaderStyle.WordWrap = True
+        __HeaderStyle.Border.Color = Color.FromArgb(152, 186, 230)
+        __HeaderStyle.Border.Direction = BorderDirEnum.Both
+        __HeaderStyle.Border.Style = BorderStyleEnum.Flat
+        __HeaderStyle.Border.Width = 1
+
+        __DataStyle = Me.RangeAnalysisFlexGrid.Styles.Add("DataStyle")
+        __DataStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
+        __DataStyle.BackColor = Common.Utility.GetWorksheetColor()
+        __DataStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
+        __DataStyle.TextAlign = TextAlignEnum.RightCenter
+        __DataStyle.Border.Color = Common.Utility.GetSummaryColor()
+        __DataStyle.Border.Direction = BorderDirEnum.Both
+        __DataStyle.Border.Style = BorderStyleEnum.Flat
+        __DataStyle.Border.Width = 1
+
+        __SubtotalStyle = Me.RangeAnalysisFlexGrid.Styles.Add("SSubtotal0")
+        __SubtotalStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
+        __SubtotalStyle.BackColor = Color.FromArgb(201, 223, 243)
+        __SubtotalStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
+        __SubtotalStyle.TextAlign = TextAlignEnum.LeftCenter
+        __SubtotalStyle.WordWrap = True
+        __SubtotalStyle.Border.Color = Common.Utility.GetSubtotalColor()
+        __SubtotalStyle.Border.Direction = BorderDirEnum.Both
+        __SubtotalStyle.Border.Style = BorderStyleEnum.Flat
+        __SubtotalStyle.Border.Width = 1
+
+        __NumStyle = Me.RangeAnalysisFlexGrid.Styles.Add("NumStyle")
+        __NumStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
+        __NumStyle.BackColor = Color.FromArgb(201, 223, 243)
+        __NumStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
+        __NumStyle.TextAlign = TextAlignEnum.RightCenter
+        __NumStyle.WordWrap = True
+        __NumStyle.Border.Color = Common.Utility.GetSubtotalColor()
+        __NumStyle.Border.Direction = BorderDirEnum.Both
+        __NumStyle.Border.Style = BorderStyleEnum.Flat
+        __NumStyle.Border.Width = 1
+      End If
+
+      ' One fixed header row and one fixed column. Column 0 stays empty and holds the tree and
+      ' the total captions.
+      Me.RangeAnalysisFlexGrid.Cols.Count = 6
+      Me.RangeAnalysisFlexGrid.Rows.Count = 1
+      Me.RangeAnalysisFlexGrid.Cols.Fixed = 1
+      Me.RangeAnalysisFlexGrid.Rows.Fixed = 1
+      ' Column 3 holds the raw cell values, which show in the "n" format.
+      Me.RangeAnalysisFlexGrid.Cols(3).Format = "n"
+
+      Me.AdjustRowHeights(Me.RangeAnalysisFlexGrid)
+
+      __FlexGrid = Nothing
+
+      __FlexGrid = Me.RangeAnalysisFlexGrid
+      Me.PrepareGrid(__FlexGrid)
+
+      __FlexGrid.SetData(0, 1, "Range")
+      __FlexGrid.SetData(0, 2, "Cell Name")
+      __FlexGrid.SetData(0, 3, "Value")
+      __FlexGrid.SetData(0, 4, "% Range")
+      __FlexGrid.SetData(0, 5, "% Set")
+
+      __FlexGrid.SetCellStyle(0, 0, __HeaderStyle)
+      __FlexGrid.SetCellStyle(0, 1, __HeaderStyle)
+      __FlexGrid.SetCellStyle(0, 2, __HeaderStyle)
+      __FlexGrid.SetCellStyle(0, 3, __HeaderStyle)
+      __FlexGrid.SetCellStyle(0, 4, __HeaderStyle)
+      __FlexGrid.SetCellStyle(0, 5, __HeaderStyle)
+
+      For Each __Range In __DistributionAnalysis.Ranges
+        If __Range IsNot Nothing AndAlso __Range.Cells.Count > 0 Then
+          For Each __DistributionCell In __Range.Cells
+            __FlexGrid.Rows.Count += 1
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 1, __Range.Name)
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 2, __DistributionCell.Name)
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 3, __DistributionCell.Value)
+            ' % Range is the cell's share of its own range, so 25 in a range of 200 gives
+            ' "12.50%". FormatNumber keeps two decimals, a leading zero, a minus sign instead of
+            ' parentheses, and digit grouping.
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 4, FormatNumber(__DistributionCell.Value / __Range.Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+            __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 3, __DataStyle)
+            __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 4, __DataStyle)
+            ' Ranges(0) serves as the whole set, because its Value is the % Set denominator. A
+            ' cell of 25 against a first range of 1000 shows "2.50%". A zero cell or a zero
+            ' first range leaves the column empty.
+            If __DistributionAnalysis.Ranges(0).Value <> 0 AndAlso __DistributionCell.Value <> 0 Then
+              __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 5, FormatNumber(__DistributionCell.Value / __DistributionAnalysis.Ranges(0).Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+            End If
+          Next
+        End If
+      Next
+
+      __FlexGrid.AllowSorting = AllowSortingEnum.None
+      ' Free merging lets the range name repeated in column 1 merge down over its cells.
+      __FlexGrid.AllowMerging = AllowMergingEnum.Free
+
+      For __Count = 0 To __FlexGrid.Cols.Count - 1
+        __FlexGrid.Cols(__Count).AllowMerging = True
+      Next
+
+      For __Count = 0 To __FlexGrid.Cols.Count - 1
+        __FlexGrid.AutoSizeCol(__Count)
+      Next
+
+      Me.AdjustRowHeights(__FlexGrid)
+
+      __FlexGrid = Nothing
+
+      __FlexGrid = Me.RangeAnalysisFlexGrid
+      Me.PrepareGrid(__FlexGrid)
+
+      __FlexGrid.Tree.Column = 0
+      __FlexGrid.SubtotalPosition = SubtotalPositionEnum.AboveData
+
+      __FlexGrid.Cols(0).Style = __SubtotalStyle
+
+      Dim __AllRange2 As CellRange
+      __AllRange2 = New CellRange()
+      If __FlexGrid.Rows.Count > 0 AndAlso __Intervals > 0 Then
+        __AllRange2 = __FlexGrid.GetCellRange(0, 0, __FlexGrid.Rows.Count - 1, 0)
+      End If
+      If __AllRange2.StyleNew IsNot __SubtotalStyle Then __AllRange2.Style = __SubtotalStyle
+
+      ' With __Intervals at 3 and six columns, columns 3 and 4 are summed and column 5 is not.
+      ' The inner loop adds only level 1, which groups on the range name in column 1.
+      For __Count = __Intervals To __FlexGrid.Cols.Count - 2
+        ' Level 0 groups on column 0, which is empty for every data row, so a single grand-total
+        ' row forms and AboveData puts it at row 1.
+        __FlexGrid.Subtotal(AggregateEnum.Sum, 0, 0, __Count, "Total {0}")
+        For __Count2 As Integer = 1 To __Intervals - 2
+          __FlexGrid.Subtotal(AggregateEnum.Sum, __Count2, __Count2, __Count, "Total {0}")
+        Next
+      Next
+
+      For __Count = 1 To __FlexGrid.Rows.Count - 1
+        If __FlexGrid.Rows(__Count).IsNode Then
+          For Each __Range In __DistributionAnalysis.Ranges
+            If __Range IsNot Nothing AndAlso __Range.Cells.Count > 0 Then
+              ' Subtotal builds captions from "Total {0}", so the level-1 row for a range named
+              ' "A" reads "Total A". Renaming it to "Total" afterwards stops a second match.
+              If __FlexGrid.Rows(__Count).Caption = "Total " & __Range.Name Then
+                __FlexGrid.SetData(__Count, 1, __Range.Name)
+                ' For example, "4 Cells" for a range with four cells.
+                __FlexGrid.SetData(__Count, 2, __Range.Cells.Count.ToString & " Cells")
+                __FlexGrid.SetData(__Count, 4, "100%")
+                __FlexGrid.SetData(__Count, 5, "")
+                If __DistributionAnalysis.Ranges(0).Value <> 0 AndAlso __Range.Value <> 0 Then
+                  __FlexGrid.SetData(__Count, 5, FormatNumber(__Range.Value / __DistributionAnalysis.Ranges(0).Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+                End If
+                __FlexGrid.Rows(__Count).Caption = "Total"
+              End If
+            End If
+          Next
+        End If
+
+        ' This runs for every row below the header, not only total rows, so it replaces the
+        ' DataStyle set while filling.
+        For __Count2 As Integer = 1 To __FlexGrid.Cols.Count - 1
+          If __Count2 >= 3 Then
+            __FlexGrid.SetCellStyle(__Count, __Count2, __NumStyle)
+          Else
+            __FlexGrid.SetCellStyle(__Count, __Count2, __SubtotalStyle)
+          End If
+        Next
+      Next
+
+      ' Row 1 is the grand-total row from the level-0 subtotal, so both percentage columns are
+      ' forced to 100% there.
+      __FlexGrid.SetData(1, 4, "100%")
+      __FlexGrid.SetData(1, 5, "100%")
+
+      For __Count = 0 To __Intervals - 1
+        __FlexGrid.Cols(__Count).AllowMerging = True
+      Next
+
+      For __Count = 0 To __FlexGrid.Cols.Count - 1
+        __FlexGrid.AutoSizeCol(__Count)
+      Next
+
+      __FlexGrid.Tree.Style = TreeStyleFlags.Lines
+
+      Me.AdjustRowHeights(__FlexGrid)
+
+      __FlexGrid = Nothing
+    Catch __Exception As Exception
+    End Try
+  End Sub
+
+#End Region
+
+End Class

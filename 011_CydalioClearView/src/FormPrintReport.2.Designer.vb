@@ -1,0 +1,52 @@
+Partial Class FormPrintReport
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Friend WithEvents C1Ribbon1 As C1.Win.C1Ribbon.C1Ribbon
+    Friend WithEvents RibbonApplicationMenu1 As C1.Win.C1Ribbon.RibbonApplicationMenu
+    Friend WithEvents RibbonConfigToolBar1 As C1.Win.C1Ribbon.RibbonConfigToolBar
+    Friend WithEvents RibbonQat1 As C1.Win.C1Ribbon.RibbonQat
+    Friend WithEvents C1StatusBar1 As C1.Win.C1Ribbon.C1StatusBar
+    Friend WithEvents rtPreview1 As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents rgFile As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RBReflow As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rgPrint As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RBPrint As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RBPagePortrait As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RBPageLandscape As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RBPageSetup As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rgZoom As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RMZoom As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RBZoomFitToWindow As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents ribbonSeparator10 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents rbtnZoom10 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom25 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom50 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom75 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom100 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom150 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom200 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom500 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoom1000 As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RBZoomOnePage As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RBZoomTwoPages As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents RMZoomMorePages As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents rbtnZoomFourPages As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoomEightPages As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnZoomTwelvePages As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rgNavigation As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents ribbonToolBar11 As C1.Win.C1Ribbon.RibbonToolBar
+    Friend WithEvents RBFirstPage As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RBPreviousPage As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rebPageNo As C1.Win.C1Ribbon.RibbonTextBox
+    Friend WithEvents rlblPageCount As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents RBNextPage As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RBLastPage As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents ribbonToolBar21 As C1.Win.C1Ribbon.RibbonToolBar
+    Friend WithEvents rbtnHistoryBack As C1.Win.C1Ribbon.RibbonSplitButton
+    Friend WithEvents ribbonSeparator5 As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents rbtnHistoryNext As C1.Win.C1Ribbon.RibbonSplitButton
+    Friend WithEvents rgTools As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents rbtnHandTool As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents rbtnTextSelectTool As C1.Win.C1Ribbon.RibbonToggleButton
+    Friend WithEvents ribbonSeparator11 As C1.Win.C1Ribbon.RibbonSeparator
+End Class

@@ -1,0 +1,4 @@
+Partial Class Graph3DStyleSource
+    Inherits System.Windows.Forms.UserControl
+
+End Class

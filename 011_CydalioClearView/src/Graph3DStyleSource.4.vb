@@ -1,0 +1,237 @@
+Imports C1.Win.C1Chart3D
+Imports Cydalio.Win.OLAP
+
+Partial Public Class Graph3DStyleSource
+    Inherits System.Windows.Forms.UserControl
+
+#Region "Declarations"
+
+#End Region
+
+#Region "Private Methods"
+
+    Private Sub InitialiseControlState(ByRef MyStyle As Style)
+        Dim mvarGraph As PivotGraph3D
+        Dim mvarBoolean As Boolean
+        ' Raised while the controls are filled, so CboSelectedArea_SelectedIndexChanged ignores
+        ' any change this triggers. It is cleared at the end even when an exception was swallowed.
+        mvarFirstPass = True
+        Try
+            ' With no style nothing is loaded, and the controls keep whatever state they had.
+            mvarBoolean = MyStyle Is Nothing
+            If mvarBoolean = True Then Exit Try
+            txtFont.Enabled = False
+            btnBorderColor.Enabled = False
+            cboAlignHorz.Enabled = False
+            cboAlignVert.Enabled = False
+            cboHatchStyle.Enabled = False
+            cboBorderThickness.Enabled = False
+            btnFont.Enabled = False
+            lblAlignment.Enabled = False
+            lblBorder.Enabled = False
+            btnBackColor2.Enabled = False
+            txtFont.Enabled = False
+            btnBorderColor.Enabled = False
+            ' In plot area mode only the first back color is loaded, taken from the chart area
+            ' itself. The font, border, alignment and hatch controls stay disabled.
+            mvarBoolean = Me.IsPlotAreaSelected
+            If mvarBoolean = True Then
+                mvarGraph = CType(Me.Caller, PivotGraph3D)
+                mvarBoolean = mvarGraph Is Nothing
+                If mvarBoolean = True Then Exit Try
+                btnBackColor1.BackColor = mvarGraph.Chart.ChartArea.BackColor
+            Else
+                txtFont.Enabled = True
+                btnBorderColor.Enabled = True
+                cboAlignHorz.Enabled = True
+                cboAlignVert.Enabled = True
+                cboHatchStyle.Enabled = True
+                cboBorderThickness.Enabled = True
+                btnFont.Enabled = True
+                lblAlignment.Enabled = True
+                lblBorder.Enabled = True
+                btnBackColor1.BackColor = MyStyle.BackColor
+                btnBackColor2.BackColor = MyStyle.BackColor2
+                txtFont.Font = MyStyle.Font
+                btnForeColor.BackColor = MyStyle.ForeColor
+                btnBorderColor.BackColor = MyStyle.Border.Color
+                ' Each SelectedIndex is the raw enum value, so the combo items must follow the
+                ' enum order from zero. A value past the list end throws and leaves the remaining
+                ' controls unloaded.
+                cboGradientStyle.SelectedIndex = CInt(MyStyle.GradientStyle)
+                cboAlignHorz.SelectedIndex = CInt(MyStyle.AlignHorz)
+                cboAlignVert.SelectedIndex = CInt(MyStyle.AlignVert)
+                cboHatchStyle.SelectedIndex = CInt(MyStyle.HatchStyle)
+                cboBorderThickness.SelectedIndex = CInt(MyStyle.Border.Thickness)
+                txtRotation.Text = MyStyle.Rotation.ToString()
+            End If
+        Catch ex As Exception
+        End Try
+        mvarFirstPass = False
+    End Sub
+
+#End Region
+
+#Region "Object Properties"
+
+    Public ReadOnly Property Caller() As IPowerPanel
+        Get
+            Caller = mvarCaller
+        End Get
+    End Property
+
+    Private Sub CboSelectedArea_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim mvarSelectedItem As ComboItemStyle
+        Dim mvarSelectedObject As Object
+        Dim mvarBooleanValue As Boolean
+        mvarBooleanValue = mvarFirstPass
+        If mvarBooleanValue = True Then Exit Sub
+        mvarBooleanValue = cboSelectedArea.Items.Count < 0
+        If mvarBooleanValue = True Then Exit Sub
+        mvarBooleanValue = cboSelectedArea.SelectedIndex < 0
+        If mvarBooleanValue = True Then Exit Sub
+        mvarSelectedObject = cboSelectedArea.SelectedItem
+        mvarBooleanValue = mvarSelectedObject Is Nothing
+        If mvarBooleanValue = True Then Exit Sub
+        mvarBooleanValue = mvarSelectedObject.GetType IsNot GetType(ComboItemStyle)
+        If mvarBooleanValue = True Then Exit Sub
+        mvarSelectedItem = CType(mvarSelectedObject, ComboItemStyle)
+        mvarBooleanValue = mvarSelectedItem.Value Is Nothing
+        If mvarBooleanValue = True Then Exit Sub
+        InitialiseControlState(CType(mvarSelectedItem.Value, Style))
+    End Sub
+
+    Public ReadOnly Property PivotGraph3D() As PivotGraph3D
+        Get
+            PivotGraph3D = mvarPivotGraph
+        End Get
+    End Property
+
+    Public ReadOnly Property Style() As Style
+        Get
+            Dim mvarSelectedItem As ComboItemStyle
+            Dim mvarSelectedObject As Object
+            Dim mvarBooleanValue As Boolean
+            mvarSelectedObject = cboSelectedArea.SelectedItem
+            mvarBooleanValue = mvarSelectedObject Is Nothing
+            If mvarBooleanValue = True Then Return Nothing
+            ' Exact type match: a subclass of ComboItemStyle counts as no selection.
+            mvarBooleanValue = mvarSelectedObject.GetType IsNot GetType(ComboItemStyle)
+            If mvarBooleanValue = True Then Return Nothing
+            mvarSelectedItem = CType(mvarSelectedObject, ComboItemStyle)
+            mvarBooleanValue = mvarSelectedItem.Value Is Nothing
+            If mvarBooleanValue = True Then Return Nothing
+            Style = CType(mvarSelectedItem.Value, Style)
+        End Get
+    End Property
+
+    Public ReadOnly Property StyleName() As String
+        Get
+            Dim mvarSelectedItem As ComboItemStyle
+            Dim mvarSelectedObject As Object
+            Dim mvarBooleanValue As Boolean
+            mvarSelectedObject = cboSelectedArea.SelectedItem
+            mvarBooleanValue = mvarSelectedObject Is Nothing
+            If mvarBooleanValue = True Then
+                StyleName = String.Empty
+                Exit Property
+            End If
+            mvarBooleanValue = mvarSelectedObject.GetType IsNot GetType(ComboItemStyle)
+            If mvarBooleanValue = True Then
+                StyleName = String.Empty
+                Exit Property
+            End If
+            mvarSelectedItem = CType(mvarSelectedObject, ComboItemStyle)
+            mvarBooleanValue = mvarSelectedItem.Value Is Nothing
+            If mvarBooleanValue = True Then
+                StyleName = String.Empty
+                Exit Property
+            End If
+            ' Empty when nothing valid is selected or the item carries no style value, even if it
+            ' has a caption.
+            StyleName = DirectCast(mvarSelectedItem.Content, String)
+        End Get
+    End Property
+
+    Public ReadOnly Property IsPlotAreaSelected() As Boolean
+        Get
+            Dim mvarBoolean1 As Boolean
+            Dim mvarBoolean2 As Boolean
+            mvarBoolean2 = IsNothing(Me.ItemStyles)
+            If mvarBoolean2 = True Then
+                mvarBoolean1 = False
+            Else
+                ' True whenever ItemStyles holds a "PlotArea" key, whatever item is picked in
+                ' cboSelectedArea. False when ItemStyles is Nothing.
+                mvarBoolean1 = Me.ItemStyles.ContainsKey(STYLE_NAME_PLOT_AREA)
+            End If
+            IsPlotAreaSelected = mvarBoolean1
+        End Get
+    End Property
+
+#End Region
+
+#Region "Control1_EventHandlers"
+
+    Private Sub OnButtonBackcolor1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim mvarGraph As PivotGraph3D
+        Dim mvarBoolean As Boolean
+        ' A selected style is required even when the plot area color is the one being changed.
+        mvarBoolean = Me.Style Is Nothing
+        If mvarBoolean = True Then Exit Sub
+        ' set the current selected color
+        Me.ColorDialog1.FullOpen = True
+        Me.ColorDialog1.Color = Me.btnBackColor1.BackColor
+        mvarBoolean = Me.ColorDialog1.ShowDialog = DialogResult.OK
+        If mvarBoolean = True Then
+            ' the end user pressed ok. Save the selected color in the color indicator 
+            Me.btnBackColor1.BackColor = Me.ColorDialog1.Color
+            mvarBoolean = Me.IsPlotAreaSelected
+            ' The plot area color goes to the chart's ChartArea, not to the selected style.
+            If mvarBoolean = True Then
+                mvarGraph = CType(Me.Caller, PivotGraph3D)
+                mvarBoolean = mvarGraph Is Nothing
+                If mvarBoolean = True Then Exit Sub
+                mvarGraph.Chart.ChartArea.BackColor = Me.ColorDialog1.Color
+            Else
+                Me.Style.BackColor = Me.ColorDialog1.Color
+            End If
+        End If
+    End Sub
+
+    Private Sub OnButtonBackColor2(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim mvarBoolean As Boolean
+        mvarBoolean = Me.Style Is Nothing
+        If mvarBoolean = True Then Exit Sub
+        ' set the current selected color
+        Me.ColorDialog1.FullOpen = True
+        Me.ColorDialog1.Color = Me.btnBackColor2.BackColor
+        mvarBoolean = Me.ColorDialog1.ShowDialog = DialogResult.OK
+        If mvarBoolean = True Then
+            ' the end user pressed ok. Save the selected color in the color indicator 
+            Me.btnBackColor2.BackColor = Me.ColorDialog1.Color
+            mvarBoolean = Me.IsPlotAreaSelected
+            ' With the plot area selected only the swatch changes; nothing is written to the
+            ' style.
+            If mvarBoolean = True Then Exit Sub
+            Me.Style.BackColor2 = Me.ColorDialog1.Color
+        End If
+    End Sub
+
+    Private Sub OnButtonFont(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim mvarBoolean As Boolean
+        mvarBoolean = Me.Style Is Nothing
+        If mvarBoolean = True Then Exit Sub
+        Me.FontDialog1.Font = Me.txtFont.Font
+        ' Any dialog result other than Cancel is taken as acceptance.
+        mvarBoolean = Not (Me.FontDialog1.ShowDialog = DialogResult.Cancel)
+        If mvarBoolean = True Then
+            ' The text box shows only the family name; the full font, with size and style, goes to
+            ' the style.
+            Me.txtFont.Text = Me.FontDialog1.Font.FontFamily.Name
+            Me.Style.Font = Me.FontDialog1.Font
+        End If
+    End Sub
+
+#End Region
+End Class

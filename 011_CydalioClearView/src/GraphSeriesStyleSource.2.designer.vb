@@ -1,0 +1,4 @@
+Partial Class GraphSeriesStyleSource
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,7 @@
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Editors
+
+Partial Class OlapReportBuilder
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+End Class

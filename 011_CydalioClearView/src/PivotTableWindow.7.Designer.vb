@@ -1,0 +1,4 @@
+Partial Class PivotTableWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+End Class

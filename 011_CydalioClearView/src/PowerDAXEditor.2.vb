@@ -1,0 +1,249 @@
+Partial Public Class PowerDAXEditor
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IStatusBar
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Common.ISuperToolTip
+    Implements Cydalio.Common.ILicense
+    Implements Cydalio.Common.IColorSchema
+    Implements Cydalio.Common.IImageList
+
+	''' <summary>
+	''' Opens the editor for a new table, taking the data source, styles and any expression from the
+	''' given DAX table.
+	''' </summary>
+	Friend Sub New(ByRef MyCaller As IPowerPanel, ByVal MySource As Cydalio.Win.OLAP.DAXTable)
+
+		' This call is required by the Windows Form Designer.
+		InitializeComponent()
+
+		' Add any initialization after the InitializeComponent() call.
+		Me.InitialiseRibbon()
+		' True only while the constructor runs LoadScripts and DAXOnLoad; it is cleared once
+		' loading ends.
+		Me.mvarFirstPass = True
+		Me.LoadScripts()
+
+		' Must be set before the caption line, which reads the caller's panel; MyCaller and its
+		' Panel must not be Nothing.
+		mvarCaller = MyCaller
+		' The form receives key events before the focused control does.
+		Me.KeyPreview = True
+		Me.Caption = Me.mvarCaller.Panel.AlternateText
+		Me.mvarDataSource = MySource.DataSource
+
+		' Only this constructor sets the styles; the other two leave them Nothing.
+		Me.mvarPivotStyles = MySource.Table.Styles
+
+		Me.mvarIsNew = True
+		Me.SourcePanel.Visible = True
+
+		' Windows Forms raises DragOver and DragDrop only when AllowDrop is True.
+		Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+
+		' A null or empty expression leaves the editor text as the designer set it.
+		If Not String.IsNullOrEmpty(MySource.Expression) Then
+			Me.DAXTextEditor.Text = MySource.Expression
+		End If
+
+		' Runs after the text is loaded and the handlers are attached, so it sees the starting
+		' expression.
+		Me.DAXOnLoad()
+		Me.mvarFirstPass = False
+
+    End Sub
+
+	''' <summary>
+	''' Opens the editor on an existing query and keeps a reference to it.
+	''' </summary>
+	Friend Sub New(ByRef MyCaller As IPowerPanel, ByVal MyDAXQuery As Cydalio.Solutions.DAXQuery)
+
+		' This call is required by the Windows Form Designer.
+		Me.InitializeComponent()
+
+		' Add any initialization after the InitializeComponent() call.
+		Me.InitialiseRibbon()
+		Me.mvarFirstPass = True
+        Me.LoadScripts()
+		Me.mvarCaller = MyCaller
+		Me.KeyPreview = True
+		Me.Caption = Me.mvarCaller.Panel.AlternateText
+		Me.mvarDataSource = MyDAXQuery.DataSource
+		' Every constructor sets this to True, including the one that opens an existing query.
+		Me.mvarIsNew = True
+		Me.SourcePanel.Visible = True
+
+		Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+
+		' Unlike the table constructor, the expression is assigned even when it is empty.
+		Me.DAXTextEditor.Text = MyDAXQuery.Expression
+        ' Only this constructor keeps the query; in the other two it stays Nothing.
+        Me.mvarDAXQuery = MyDAXQuery
+
+		Me.DAXOnLoad()
+		Me.mvarFirstPass = False
+    End Sub
+
+    ''' <summary>
+    ''' Opens the editor on a bare data source with the editor text as the designer set it.
+    ''' </summary>
+    Friend Sub New(ByRef MyCaller As IPowerPanel, ByVal MySource As Cydalio.Solutions.DataSource)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        Me.InitialiseRibbon()
+        mvarFirstPass = True
+        Me.LoadScripts()
+        mvarCaller = MyCaller
+        Me.KeyPreview = True
+        Me.Caption = Me.mvarCaller.Panel.AlternateText
+        Me.mvarDataSource = MySource
+        Me.mvarIsNew = True
+        Me.SourcePanel.Visible = True
+
+        Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+
+        Me.DAXOnLoad()
+        mvarFirstPass = False
+
+    End Sub
+
+	Public ReadOnly Property Caller() As Cydalio.ClearView.IPowerPanel
+		Get
+			Return Me.mvarCaller
+		End Get
+	End Property
+
+
+	Public ReadOnly Property IsSave() As Boolean
+		Get
+			Return Me.mvarIsSave
+		End Get
+	End Property
+
+	Public ReadOnly Property DataSource() As Cydalio.Solutions.DataSource
+		Get
+			Return Me.mvarDataSource
+		End Get
+	End Property
+
+	Public ReadOnly Property IsNew() As Boolean
+		Get
+			Return Me.mvarIsNew
+		End Get
+	End Property
+
+	Public ReadOnly Property DialogOk() As Boolean
+		Get
+			Return Me.mvarDialogOk
+		End Get
+	End Property
+
+	Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
+		Get
+            ' DirectCast throws InvalidCastException when CubeObject is not a Cube; Nothing passes
+            ' through as Nothing.
+            Return DirectCast(Me.DAXSources.CubeObject, Cydalio.Connectors.Olap.Cube)
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property DimensionsSource() As DimOlapReport
+        Get
+
+			Dim xMultiSet As Boolean
+            ' The grid is built only on first use and only when MultiSet is set; while MultiSet is
+            ' Nothing this returns Nothing. Once built, the grid is reused, so a later change of
+            ' MultiSet is not picked up here.
+            If Me.WOLAPDimGrid Is Nothing AndAlso Not Me.MultiSet Is Nothing Then xMultiSet = True Else xMultiSet = False
+
+			If xMultiSet = True Then
+
+				Me.WOLAPDimGrid = New DimOlapReport(Win.OLAP.DimensionAreaEnum.cBody)
+                Me.WOLAPDimGrid.DisplayMode = Win.OLAP.DimensionDisplayMode.Dimensions
+                Me.WOLAPDimGrid.Dock = System.Windows.Forms.DockStyle.Fill
+                Me.WOLAPDimGrid.DataSource = Me.DataSource
+                Me.WOLAPDimGrid.Source = Me.MultiSet
+                Me.WOLAPDimGrid.Refresh()
+
+            End If
+
+            Return DirectCast(Me.WOLAPDimGrid, DimOlapReport)
+
+        End Get
+    End Property
+
+
+    Public ReadOnly Property MeasureSource() As DimOlapReport
+        Get
+
+			' 1 = 1 is True and 1 = 2 is False, so the grid is built whenever it does not exist
+			' yet, even when MultiSet is Nothing.
+			Dim xMultiSet As Boolean = If(Me.WOLAPMeaGrid Is Nothing, 1 = 1, 1 = 2)
+
+			If xMultiSet = True Then
+				Me.WOLAPMeaGrid = New DimOlapReport(Win.OLAP.DimensionAreaEnum.cBody)
+                Me.WOLAPMeaGrid.DisplayMode = Win.OLAP.DimensionDisplayMode.MeasureGroups
+                Me.WOLAPMeaGrid.Dock = System.Windows.Forms.DockStyle.Fill
+                Me.WOLAPMeaGrid.DataSource = Me.DataSource
+                Me.WOLAPMeaGrid.Source = Me.MultiSet
+                Me.WOLAPMeaGrid.Refresh()
+            End If
+
+            Return DirectCast(Me.WOLAPMeaGrid, DimOlapReport)
+
+        End Get
+    End Property
+
+    Public ReadOnly Property NamedSetSource() As DimOlapReport
+        Get
+
+            If Me.WOLAPSetGrid Is Nothing Then
+                Me.WOLAPSetGrid = New DimOlapReport(Win.OLAP.DimensionAreaEnum.cBody)
+                Me.WOLAPSetGrid.DisplayMode = Win.OLAP.DimensionDisplayMode.NamedSets
+                Me.WOLAPSetGrid.Dock = System.Windows.Forms.DockStyle.Fill
+                Me.WOLAPSetGrid.DataSource = Me.DataSource
+                Me.WOLAPSetGrid.Source = Me.MultiSet
+                Me.WOLAPSetGrid.Refresh()
+            End If
+
+			Return DirectCast(Me.WOLAPSetGrid, DimOlapReport)
+
+		End Get
+	End Property
+
+	Public ReadOnly Property DAXFunctionSource() As Cydalio.Win.OLAP.DAXFunctionSource Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXFunctionSource
+		Get
+			' Built once and cached. The function types selected at first access decide its
+			' content, and later selection changes do not rebuild it while the cached instance
+			' exists.
+			If Me.mvarPivotFunctionSource Is Nothing Then
+				Me.mvarPivotFunctionSource = DaxFunctionNavigator.GetDaxFunctionSource(Me.DataSource, Me.DaxTable, Me.FunctionTypeListBox.SelectedItems)
+                Me.mvarPivotFunctionSource.ColorSchema = Me.ColorSchema
+                Me.mvarPivotFunctionSource.Refresh()
+            End If
+
+            Return Me.mvarPivotFunctionSource
+
+        End Get
+    End Property
+
+End Class

@@ -1,0 +1,269 @@
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+
+Partial Public Class PowerDAXEditor
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IStatusBar
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements ISuperToolTip
+    Implements ILicense
+    Implements IColorSchema
+    Implements IImageList
+
+#Region " Private Variables "
+
+#End Region
+
+#Region " Button Controls "
+
+    Private Sub ButtonOK_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        ' Trim makes a query of only whitespace count as undefined.
+        If String.IsNullOrEmpty(Trim(Me.DAXTextBox.Text)) Then
+            MessageBox.Show("DAX query is not defined", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        ' Without a DAXQuery, the dialog closes as OK without requiring a test or a save.
+        If Me.mvarDAXQuery IsNot Nothing Then
+            Try
+                ' Saving needs the table produced by testing the query.
+                If Me.DAXTable Is Nothing Then
+                    MessageBox.Show("Please test the query before saving", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                Else
+                    Me.DAXTable.Save(Me.mvarDAXQuery, True)
+                End If
+            Catch ex As Exception
+
+            End Try
+        End If
+        ' Set before Close so the caller can read the result after the form closes.
+        Me.mvarDialogOk = True
+        Me.Close()
+    End Sub
+
+    Private Sub ButtonCancel_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Me.mvarDialogOk = False
+        Me.Close()
+    End Sub
+
+#End Region
+
+#Region " IColorSchema Implementation "
+
+    ''' <summary>
+    ''' Assignments are ignored, and the value is always read from MainForm.
+    ''' </summary>
+    Public Property ColorSchema() As ColorSchemaEnum Implements IColorSchema.ColorSchema
+        Get
+            Return Me.MainForm.ColorSchema
+        End Get
+        Set(ByVal MyValue As ColorSchemaEnum)
+        End Set
+    End Property
+
+#End Region
+
+#Region " ISuperToolTip Implementation "
+
+    Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
+        Get
+            Return Me.MainForm.C1SuperTooltip
+        End Get
+    End Property
+
+    Public Property ShowToolTips() As Boolean Implements ISuperToolTip.ShowToolTips
+        Get
+            Return Me.MainForm.ShowToolTips
+        End Get
+        Set(ByVal value As Boolean)
+        End Set
+    End Property
+
+#End Region
+
+#Region " ILicense Implementation "
+
+    Public ReadOnly Property License() As LicenseEnum Implements ILicense.License
+        Get
+            Return Me.MainForm.License
+        End Get
+    End Property
+
+#End Region
+
+#Region " IImageList Implementation "
+
+    Public ReadOnly Property ImageList32() As ImageList Implements IImageList.ImageList32
+        Get
+            Return Me.MainForm.ImageList32
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageList16() As ImageList Implements IImageList.ImageList16
+        Get
+            Return Me.MainForm.ImageList16
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageList24() As ImageList Implements IImageList.ImageList24
+        Get
+            Return Me.MainForm.ImageList24
+        End Get
+    End Property
+
+#End Region
+
+#Region " IStatusBar Implementation "
+
+    Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
+        Me.LabelStatusBarProgress.Text = MyText
+        If MySetProgressBar Then
+            ' The bar is not true progress. It shows 50 while a message is shown and 0 when the
+            ' message is empty or the bar is turned off.
+            If Me.LabelStatusBarProgress.Text = "" Then
+                Me.ProgressBarStatusBar.Value = 0
+            Else
+                Me.ProgressBarStatusBar.Value = 50
+            End If
+        Else
+            Me.ProgressBarStatusBar.Value = 0
+        End If
+        Me.StatusBar.Refresh()
+    End Sub
+
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
+        Me.StatusBarPanel1.Text = "(" & PanelDefaultText1 & ")"
+        Me.StatusBarPanel2.Text = "(" & PanelDefaultText2 & ")"
+        Me.LabelStatusBarConnection.Text = "(" & PanelDefaultText3 & ")"
+        Me.StatusBarPanel1.ToolTipText = String.Empty
+        Me.StatusBarPanel2.ToolTipText = String.Empty
+        Me.LabelStatusBarConnection.ToolTipText = String.Empty
+        ' The connection description is filled only while Tag is unset, using at most the first 34
+        ' characters of the name.
+        If Me.LabelStatusBarConnection.Tag Is Nothing Then
+            Me.LabelStatusBarConnection.Description = Microsoft.VisualBasic.Left(Me.Connection.LIVE_CONNECTION_NAME, 34)
+        End If
+
+        Dim blnIsSelected As Boolean
+        blnIsSelected = (Me.DocumentManager IsNot Nothing AndAlso Me.DocumentManager.SelectedContent IsNot Nothing)
+        ' With no selected document, the panels keep the default texts set above.
+        If Not blnIsSelected Then
+            Exit Sub
+        End If
+        Me.StatusBarPanel1.Text = CStr(Me.DocumentManager.SelectedContent.Tag)
+        Me.StatusBarPanel2.Text = Me.DocumentManager.SelectedContent.Parent.Text
+        Me.LabelStatusBarConnection.Text = Me.DocumentManager.SelectedContent.Text
+    End Sub
+
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
+
+    End Sub
+
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        Dim objData As IDataObject
+        Try
+            Me.ButtonCut.Enabled = (Me.DAXTextBox.SelectedText.Length > 0)
+            Me.ButtonCopy.Enabled = (Me.DAXTextBox.SelectedText.Length > 0)
+            ' Paste starts disabled, so it stays off if reading the clipboard throws.
+            Me.ButtonPaste.Enabled = False
+            Me.ButtonUndo.Enabled = Me.DAXTextBox.Document.UndoStack.CanUndo
+            Me.ButtonRedo.Enabled = Me.DAXTextBox.Document.UndoStack.CanRedo
+            Me.ButtonFind.Enabled = (Me.DAXTextBox.Text.Length > 0 AndAlso Me.TextBoxFind.Text.Length > 0)
+            ' Replace buttons depend on the replace text, not the find text.
+            Me.ButtonReplace.Enabled = (Me.DAXTextBox.Text.Length > 0 AndAlso Me.TextBoxReplace.Text.Length > 0)
+            Me.ButtonReplaceAll.Enabled = (Me.DAXTextBox.Text.Length > 0 AndAlso Me.TextBoxReplace.Text.Length > 0)
+            ' Find Next and Find All follow the Find button's state.
+            Me.ButtonFindNext.Enabled = Me.ButtonFind.Enabled
+            Me.ButtonFindAll.Enabled = Me.ButtonFind.Enabled
+            objData = Clipboard.GetDataObject()
+            Me.ButtonPaste.Enabled = objData.GetDataPresent(DataFormats.Text)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Public Sub SetCursor(ByVal MyCursor As Cursor) Implements IStatusBar.SetCursor
+        Me.Cursor = MyCursor
+    End Sub
+
+#End Region
+
+#Region " Properties "
+
+    Friend Property FindString() As String
+        Get
+            ' The getter never returns Nothing. A Nothing value is stored back as an empty string.
+            If String.IsNullOrEmpty(mvarFindString) Then
+                mvarFindString = String.Empty
+            End If
+            Return mvarFindString
+        End Get
+        Set(ByVal Value As String)
+            mvarFindString = Value
+        End Set
+    End Property
+
+    Friend Property ReplaceString() As String
+        Get
+            If String.IsNullOrEmpty(mvarReplaceString) Then
+                mvarReplaceString = String.Empty
+            End If
+            Return mvarReplaceString
+        End Get
+        Set(ByVal Value As String)
+            mvarReplaceString = Value
+        End Set
+    End Property
+
+#End Region
+
+#Region " Methods "
+
+    Private Function FindText(ByRef MyRegex As System.Text.RegularExpressions.Regex, ByVal MyStartPos As Integer) As Integer
+        Try
+            Dim objMatch As System.Text.RegularExpressions.Match
+            Dim intLine As Integer
+
+            ' The regex runs on the text from MyStartPos onward, so match indexes are relative to
+            ' it. With MyStartPos 10, a match at index 3 starts at offset 13.
+            objMatch = MyRegex.Match(Me.DAXTextBox.Text.Substring(MyStartPos))
+
+            If Not objMatch.Success Then
+                MessageBox.Show("The specified text was not found.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return 0
+            End If
+
+            intLine = Me.DAXTextBox.Document.GetLineNumberForOffset(objMatch.Index + MyStartPos)
+            Me.DAXTextBox.ActiveTextAreaControl.Caret.Line = intLine
+            Me.DAXTextBox.Select(objMatch.Index + MyStartPos, objMatch.Length)
+
+            mvarFindNextRegex = MyRegex
+            ' Stores the match start, not its end, so FindNextText resumes one character later and
+            ' can find a match that overlaps the previous one.
+            mvarFindNextStartPos = objMatch.Index + MyStartPos
+
+            Me.DAXTextBox.ScrollTo(objMatch.Index + objMatch.Length + MyStartPos)
+            ' Returns the offset just past the match. With start 10, index 3 and length 5, it
+            ' returns 18. It returns 0 when nothing is found.
+            Return objMatch.Index + objMatch.Length + MyStartPos
+
+        Catch ex As Exception
+
+        End Try
+    End Function
+
+    Private Sub FindNextText()
+        ' Without an earlier successful find, there is no pattern to repeat.
+        If mvarFindNextRegex Is Nothing Then
+            Exit Sub
+        End If
+
+        ' Starting at the last match start plus 1 moves past that match, so the same match is not
+        ' found again.
+        FindText(mvarFindNextRegex, mvarFindNextStartPos + 1)
+    End Sub
+
+#End Region
+
+End Class

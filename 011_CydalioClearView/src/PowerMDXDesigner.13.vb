@@ -1,0 +1,344 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Text.RegularExpressions
+
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.Repository
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.SQL
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.Controls.CSharp
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Common
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapParser
+Imports Cydalio.Solutions
+
+Imports Cydalio.DBServer
+Imports Cydalio.OlapServer
+Imports Cydalio.ReportingServices
+
+
+Imports C1.C1Excel
+Imports C1.Win.C1Report
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1SuperTooltip
+Imports System.IO
+
+Partial Public Class PowerMDXDesigner
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IStatusBar, Cydalio.Common.ISuperToolTip, IDesignOlapReport, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Solutions.IQueryHistory, Cydalio.Common.ILicense, Cydalio.Common.IImageList, Cydalio.Common.IColorSchema
+
+#Region "Solutions Editors"
+
+
+#End Region
+
+#Region "Menu"
+    Private Sub MenuSave_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim SingleFile As Cydalio.Solutions.SolutionFile
+
+        If Me.ParserBuilder Is Nothing Then
+            Return
+        End If
+
+        If Me.DataSource Is Nothing Then
+            Exit Sub
+        End If
+
+        If Me.DataSource.Parent Is Nothing Then
+            Exit Sub
+        End If
+
+        If Me.DataSource.Parent.Parent Is Nothing Then
+            Exit Sub
+        End If
+
+        SingleFile = Nothing
+
+        ' Open Form
+        Dim myForm As IPowerPanel = CType(Me.CallerForm, IPowerPanel)
+
+        Using myResults As DialogSave = _
+            New DialogSave(myForm, _
+               CType(Me.DataSource.Parent.Parent, Solution))
+
+            myResults.ShowDialog(Me)
+            SingleFile = CType(myResults.ReturnObject, SolutionFile)
+
+            ' Add the File
+            If SingleFile IsNot Nothing Then
+                Me.CallerForm.SolutionExplorer.AddFile(SingleFile)
+            End If
+        End Using
+
+        ' A cancelled dialog returns no file, and nothing is saved.
+        If SingleFile Is Nothing Then Return
+
+        ' All exceptions are swallowed. The file was already added to the explorer above, so it
+        ' stays there even if writing the query fails.
+        Try
+            Dim SingleSheetType As ReportSheetType
+            Dim myReportSheet1 As ReportSheet
+
+            Dim myGroup As ReportGroup
+            Dim myPanel As ReportPanel
+
+            Dim myGroupType As ReportGroupType
+            Dim myPanelType As ReportPanelType
+
+            ' See if the report exists
+            Dim SheetTypes As ReportSheetTypes = CType(RepositoryReportSheetTypes(CVDashboardLayoutEnum.Undefined, Me.mvarDataSource.Parent.Parent), ReportSheetTypes)
+
+            If SheetTypes Is Nothing Then Exit Sub
+
+            If SheetTypes.Count <= 0 Then Exit Sub
+
+            ' Only the first sheet, group and panel type are used. Each is renamed after the
+            ' chosen file.
+            SingleSheetType = SheetTypes(0)
+            SingleSheetType.Name = SingleFile.Name
+
+            If SingleSheetType.ReportGroupTypes.Count <= 0 Then Exit Sub
+
+            ' Set Group
+            myGroupType = SingleSheetType.ReportGroupTypes(0)
+
+            If myGroupType.ReportPanelTypes.Count <= 0 Then Exit Sub
+
+            ' Now we have the group
+            ' Set Panel
+            myPanelType = myGroupType.ReportPanelTypes(0)
+
+            ' The panel type carries the cube, MDX and caption into the report that CreateReport
+            ' builds.
+            myPanelType.Name = SingleFile.Name
+            myPanelType.CubeName = Me.ParserBuilder.CubeName
+            myPanelType.MDX = Me.ParserBuilder.MDX
+            myPanelType.Caption = Me.ParserBuilder.Caption
+
+            ' Set Report
+            CreateReport(SingleFile, _
+                SheetTypes, New Cydalio.Solutions.LinkedParameters, String.Empty, False)
+
+            ' This assumes CreateReport produced at least one sheet, group and panel, matching the
+            ' types passed in.
+            myReportSheet1 = SingleFile.ReportSheets(0)
+            myGroup = myReportSheet1.ReportGroups(0)
+
+            ' Now we have the panel.
+            myPanel = myGroup.ReportPanels(0)
+
+            If myPanel.Document Is Nothing Then Exit Sub
+
+            ' The query is written to the panel's document file. Without a document, nothing is
+            ' saved.
+            Me.ParserBuilder.Save(myPanel.Document.FileName, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+#End Region
+
+#Region "Menu Security"
+    Private Sub RTBSecurityContextCurrent_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        ' A call with no sender resets to the current-user context, the same as the Case Else
+        ' branch.
+        If MySender Is Nothing Then
+            RTBSecurityContextCurrent.Checked = True
+            RTBSecurityContextUser.Checked = False
+            RTBSecurityContextRole.Checked = False
+            RTxtSecurityContextName.Enabled = False
+            RBSecurityConextUsersSelect.Enabled = False
+            Return
+        End If
+
+        ' Each case compares the sender by reference against the ribbon buttons.
+        Select Case True
+            Case MySender Is RTBSecurityContextCurrent
+                RTBSecurityContextCurrent.Checked = True
+                RTBSecurityContextUser.Checked = False
+                RTBSecurityContextRole.Checked = False
+                RTxtSecurityContextName.Enabled = False
+                RBSecurityConextUsersSelect.Enabled = False
+
+            Case MySender Is RTBSecurityContextUser
+                RTBSecurityContextCurrent.Checked = False
+                RTBSecurityContextUser.Checked = True
+                RTBSecurityContextRole.Checked = False
+                RTxtSecurityContextName.Enabled = True
+                RBSecurityConextUsersSelect.Enabled = True
+
+            ' A role name is typed by hand, so the name box is enabled but the directory user
+            ' picker is not.
+            Case MySender Is RTBSecurityContextRole
+                RTBSecurityContextCurrent.Checked = False
+                RTBSecurityContextUser.Checked = False
+                RTBSecurityContextRole.Checked = True
+                RTxtSecurityContextName.Enabled = True
+                RBSecurityConextUsersSelect.Enabled = False
+
+            Case Else
+                RTBSecurityContextCurrent.Checked = True
+                RTBSecurityContextUser.Checked = False
+                RTBSecurityContextRole.Checked = False
+                RTxtSecurityContextName.Enabled = False
+                RBSecurityConextUsersSelect.Enabled = False
+        End Select
+
+    End Sub
+
+    Private Sub RBSecurityConextUsersSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim myForm As New FormSelectADUsers( _
+            Me.imgLibPowerPanel16, _
+            Me.ADConnectionString)
+
+
+        Try
+            myForm.ShowDialog(Me)
+
+            If myForm.IsSelected Then
+                If myForm.SelectedUser IsNot Nothing Then
+                    ' The domain comes from the logged-on user, not from the picked account, e.g.
+                    ' DOMAIN\account.
+                    RTxtSecurityContextName.Text = (Environment.UserDomainName + "\" + CType(myForm.SelectedUser, ADUser).SAMAccountName)
+                End If
+            End If
+        Finally
+            ' The dialog is disposed even if ShowDialog throws.
+            If myForm Is Nothing = False Then
+                myForm.Dispose()
+            End If
+        End Try
+    End Sub
+#End Region
+
+#Region "History"
+    ''' <summary>
+    ''' This index is 1-based: with 3 entries, index 1 disables First and Previous, and index 3
+    ''' disables Next and Last.
+    ''' </summary>
+    Public ReadOnly Property CurrentHistoryIndex() As Integer Implements IPivotTableEvents.CurrentHistoryIndex
+        Get
+
+            Return Me.mvarCurrentHistoryIndex
+
+        End Get
+    End Property
+
+    Public ReadOnly Property PivotHistories() As PivotHistories Implements IPivotTableEvents.PivotHistories
+        Get
+
+
+            ' Created on first read, so callers never get Nothing.
+            If Me.mvarPivotHistories Is Nothing Then
+                Me.mvarPivotHistories = New PivotHistories
+            End If
+
+            Return Me.mvarPivotHistories
+
+        End Get
+    End Property
+
+    Public ReadOnly Property IsHistoryOn() As Boolean Implements IPivotTableEvents.IsHistoryOn
+        Get
+
+            Return Me.mvarHistoryOn
+
+        End Get
+    End Property
+
+    Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements IPivotTableEvents.IsMoveFirstEnabled
+        Get
+
+            ' With fewer than two entries there is nowhere to move, whatever the index.
+            If Me.PivotHistories.Count > 1 Then
+                Return Me.CurrentHistoryIndex > 1
+            End If
+
+            Return False
+
+        End Get
+    End Property
+
+    Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements IPivotTableEvents.IsMovePreviousEnabled
+        Get
+
+            If Me.PivotHistories.Count > 1 Then
+                Return Me.CurrentHistoryIndex > 1
+            End If
+
+            Return False
+
+        End Get
+    End Property
+
+    Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements IPivotTableEvents.IsMoveNextEnabled
+        Get
+
+            If Me.PivotHistories.Count > 1 Then
+                Return Me.CurrentHistoryIndex < Me.PivotHistories.Count
+            End If
+
+            Return False
+
+        End Get
+    End Property
+
+    Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements IPivotTableEvents.IsMoveLastEnabled
+        Get
+            If Me.PivotHistories.Count > 1 Then
+                Return Me.CurrentHistoryIndex < Me.PivotHistories.Count
+            End If
+
+            Return False
+        End Get
+    End Property
+
+    Public Sub MoveFirst() Implements IPivotTableEvents.MoveFirst
+
+        ' Zero or one entry makes this a no-op.
+        If Me.PivotHistories.Count <= 1 Then Return
+
+        ' Move backwards...
+        Me.mvarHistoryOn = False
+
+        Try
+            Dim mySingleHistory As PivotHistory = Me.PivotHistories(0)
+
+            ' Restore History.
+            If mySingleHistory Is Nothing = True Then
+                Me.mvarHistoryOn = True
+                Return
+            End If
+
+            If mySingleHistory.Tag Is Nothing = True Then
+                Me.mvarHistoryOn = True
+                Return
+            End If
+
+            ' The entry's own Index is used rather than the list position 0, because the move
+            ' properties treat the index as 1-based.
+            mvarCurrentHistoryIndex = mySingleHistory.Index
+
+            ' The exact-type test ignores tags of a derived type, yet the index above has already
+            ' moved to this entry.
+            If mySingleHistory.Tag.GetType Is GetType(ParserBuilder) = True Then
+                Me.ParserBuilder = CType(mySingleHistory.Tag, ParserBuilder)
+            End If
+
+        Catch ex As Exception
+            Me.mvarHistoryOn = True
+            Return
+        Finally
+        End Try
+    End Sub
+
+#End Region
+
+
+End Class

@@ -1,0 +1,141 @@
+Imports Cydalio.Solutions
+Imports Cydalio.Common
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Win.Controls
+
+Partial Public Class PowerMDXDesigner
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IStatusBar
+    Implements ISuperToolTip
+    Implements IDesignOlapReport
+    Implements IPivotTableEvents
+    Implements IQueryHistory
+    Implements ILicense
+    Implements IImageList
+    Implements IColorSchema
+
+#Region " IDesignOlapReport Data Properties "
+
+    Public ReadOnly Property NamedSetSource() As Cydalio.Win.OLAP.DimOlapReport
+        Get
+            ' Created once and kept. It is bound to the pivot table at that moment and filled to
+            ' its container.
+            If Me.mvarNamedSetSource Is Nothing Then
+                Me.mvarNamedSetSource = New DimOlapReport(Me.Cube, DimensionDisplayMode.MemberProperties)
+                Me.mvarNamedSetSource.Init(Me.PivotTable)
+                Me.mvarNamedSetSource.Dock = DockStyle.Fill
+            End If
+
+            Return CType(Me.mvarNamedSetSource, DimOlapReport)
+        End Get
+    End Property
+    Public ReadOnly Property RowData() As Cydalio.Win.OLAP.DataOlapReport
+        Get
+            ' Each data panel is created on first read and the same instance is returned
+            ' afterwards. The enum value fixes which area it serves.
+            If Me.mvarRowData Is Nothing Then
+                Me.mvarRowData = New DataOlapReport(Me, DataOlapReportEnum.RowData)
+                Me.mvarRowData.Init(Me.PivotTable)
+            End If
+
+            Return Me.mvarRowData
+        End Get
+    End Property
+
+    Public ReadOnly Property ColumnData() As Cydalio.Win.OLAP.DataOlapReport
+        Get
+            If Me.mvarColumnData Is Nothing Then
+                Me.mvarColumnData = New DataOlapReport(Me, DataOlapReportEnum.ColumnData)
+                Me.mvarColumnData.Init(Me.PivotTable)
+            End If
+
+            Return Me.mvarColumnData
+        End Get
+    End Property
+
+    Public ReadOnly Property FilterData() As Cydalio.Win.OLAP.DataOlapReport
+        Get
+            If Me.mvarFilterData Is Nothing Then
+                Me.mvarFilterData = New DataOlapReport(Me, DataOlapReportEnum.FilterData)
+                Me.mvarFilterData.Init(Me.PivotTable)
+            End If
+
+            Return Me.mvarFilterData
+        End Get
+    End Property
+
+    Public ReadOnly Property SubcubeData() As Cydalio.Win.OLAP.DataOlapReport
+        Get
+            If Me.mvarSubcubeData Is Nothing Then
+                Me.mvarSubcubeData = New DataOlapReport(Me, DataOlapReportEnum.SubcubeData)
+                Me.mvarSubcubeData.Init(Me.PivotTable)
+            End If
+
+            Return Me.mvarSubcubeData
+        End Get
+    End Property
+
+    Public ReadOnly Property RowFunctionsData() As Cydalio.Win.OLAP.FunctionOlapReport
+        Get
+            If Me.mvarRowFunctionOlapReport Is Nothing Then
+                ' LoadFunctions runs only once, right after Init, when the panel is first created.
+                Me.mvarRowFunctionOlapReport = New FunctionOlapReport(Me, DataOlapReportEnum.RowData)
+                Me.mvarRowFunctionOlapReport.Init(Me.PivotTable)
+                Me.mvarRowFunctionOlapReport.LoadFunctions()
+            End If
+
+            Return Me.mvarRowFunctionOlapReport
+        End Get
+    End Property
+
+    Public ReadOnly Property ColumnFunctionsData() As Cydalio.Win.OLAP.FunctionOlapReport
+        Get
+            If Me.mvarColumnFunctionOlapReport Is Nothing Then
+                Me.mvarColumnFunctionOlapReport = New FunctionOlapReport(Me, DataOlapReportEnum.ColumnData)
+                Me.mvarColumnFunctionOlapReport.Init(Me.PivotTable)
+                Me.mvarColumnFunctionOlapReport.LoadFunctions()
+            End If
+
+            Return Me.mvarColumnFunctionOlapReport
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Reads the field, not the PivotTable property, so checking availability never creates the
+    ''' pivot table as a side effect.
+    ''' </summary>
+    Public ReadOnly Property IsPivotTableAvailable() As Boolean Implements IPivotTableEvents.IsPivotTableAvailable
+        Get
+            Return Me.mvarPivotTable IsNot Nothing
+        End Get
+    End Property
+
+    Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable
+        Get
+            ' Built on first access and cached. Every panel getter passes this property to Init,
+            ' so whichever panel is read first also builds the pivot table and attaches it to the
+            ' panel.
+            If Me.mvarPivotTable Is Nothing Then
+                Me.mvarPivotTable = Me.OlapSource.CreatePivotTable(Me.CubeName)
+                ' ImageList and BackColor are set before Initialize, while Owner and ForeColor are
+                ' set after it. Keep that split when adding settings, since Initialize runs
+                ' between them.
+                Me.mvarPivotTable.ImageList = Me.ImageList
+                Me.mvarPivotTable.BackColor = Me.ColorSchema.BackColor
+                Me.mvarPivotTable.Initialize()
+                Me.mvarPivotTable.Owner = Me.PivotTablePanel
+                Me.mvarPivotTable.ForeColor = Me.ColorSchema.ForeColor
+                ' The control is added to PivotTablePanel and its data source is set only here, so
+                ' this happens once per cached pivot table.
+                Me.PivotTablePanel.Controls.Add(Me.mvarPivotTable)
+                Me.PivotTablePanel.DataSource = Me.OlapSource
+            End If
+
+            Return CType(Me.mvarPivotTable, Cydalio.Win.OLAP.PivotTable)
+        End Get
+    End Property
+
+#End Region
+
+End Class

@@ -1,0 +1,326 @@
+Imports System.ComponentModel
+Imports Cydalio.Common
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerMDXEditor
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IStatusBar, IPivotTableEvents, ISuperToolTip, ILicense, IColorSchema, IImageList
+
+#Region " Private Member Variables "
+
+#End Region
+
+#Region " Private Methods - Form Events "
+
+    ''' <summary>
+    ''' Accepts only text that builds pivot data with at least one measure and non-empty columns
+    ''' and rows expressions; on any failure it shows a message and the dialog stays open.
+    ''' </summary>
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim mvarPivotData As PivotData
+        Dim mvarResult As Boolean
+        Dim mvarIsEmpty As Boolean
+
+        ' Trim makes whitespace-only text count as empty, so no PivotData is built for it.
+        mvarIsEmpty = String.IsNullOrEmpty(Trim(Me.PMDXEditor1.DocumentText))
+        If mvarIsEmpty Then
+            MessageBox.Show(My.Resources.NoMDXMessage, "PowerPanels",
+                            MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End If
+
+        mvarPivotData = New PivotData(Me.Cube,
+                                      Me.PMDXEditor1.DocumentText, False)
+
+        mvarResult = False
+        ' All three parts are required; a query with measures but no row or column axis is
+        ' rejected.
+        mvarResult = mvarPivotData.Measures.Count > 0 AndAlso
+                     Not String.IsNullOrEmpty(mvarPivotData.ColumnsExpression)
+        mvarResult = mvarResult AndAlso
+                     Not String.IsNullOrEmpty(mvarPivotData.RowsExpression)
+
+        ' mvarIsEmpty is reused here to mean the check failed, not that the text is empty.
+        mvarIsEmpty = Not mvarResult
+        If mvarIsEmpty Then
+            MessageBox.Show("MDX is not correct.", "PowerPanels",
+                            MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return
+        End If
+
+        ' The flag is set before Close so that anything reading it during or after closing
+        ' sees the accepted state.
+        Me.mvarDialogOk = True
+
+        Me.Close()
+    End Sub
+
+    Private Sub OnButtonCancelClick(ByVal MySender As Object,
+                                    ByVal e As EventArgs)
+        Me.mvarDialogOk = False
+
+        Me.Close()
+    End Sub
+
+    Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+#End Region
+
+#Region " Properties "
+
+    Public ReadOnly Property C1SuperTooltip As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
+        Get
+            Return Me.MainForm.C1SuperTooltip
+        End Get
+    End Property
+
+    Public Property ShowToolTips As Boolean Implements ISuperToolTip.ShowToolTips
+        Get
+            Return Me.MainForm.ShowToolTips
+        End Get
+        Set(ByVal value As Boolean)
+        End Set
+    End Property
+
+    Public ReadOnly Property License As Cydalio.Common.Constants.LicenseEnum Implements ILicense.License
+        Get
+            Return Me.MainForm.License
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageList32 As ImageList Implements IImageList.ImageList32
+        Get
+            Return Me.MainForm.ImageList32
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageList16 As ImageList Implements IImageList.ImageList16
+        Get
+            Return Me.MainForm.ImageList16
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageList24 As ImageList Implements IImageList.ImageList24
+        Get
+            Return Me.MainForm.ImageList24
+        End Get
+    End Property
+
+    Public Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum Implements IColorSchema.ColorSchema
+        Get
+            Return Me.MainForm.ColorSchema
+        End Get
+        Set(ByVal MyValue As Cydalio.Common.Constants.ColorSchemaEnum)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The getter never returns Nothing, so callers such as InitialiseRibbon can call Trim on
+    ''' it directly.
+    ''' </summary>
+    Friend Property FindString As String
+        Get
+            If String.IsNullOrEmpty(mvarFindString) Then
+                mvarFindString = String.Empty
+            End If
+            Return mvarFindString
+        End Get
+        Set(ByVal value As String)
+            mvarFindString = value
+        End Set
+    End Property
+
+    Friend Property ReplaceString As String
+        Get
+            If String.IsNullOrEmpty(mvarReplaceString) Then
+                mvarReplaceString = String.Empty
+            End If
+            Return mvarReplaceString
+        End Get
+        Set(ByVal value As String)
+            mvarReplaceString = value
+        End Set
+    End Property
+
+#End Region
+
+#Region " Private Methods - Status Bar "
+
+#Region " SetSatusBarMenus "
+    ''' <summary>
+    ''' The bar shows 0 when the text is empty or MySetProgressBar is False, and a fixed 50
+    ''' otherwise. Update repaints the bar at once, before the caller's work continues.
+    ''' </summary>
+    Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
+        Me.StatusBarPanelStatus.Text = MyText
+
+        If MySetProgressBar Then
+            If Me.StatusBarPanelStatus.Text = "" Then
+                Me.ProgressBar1.Value = 0
+            Else
+                Me.ProgressBar1.Value = 50
+            End If
+        Else
+            Me.ProgressBar1.Value = 0
+        End If
+
+        Me.C1StatusBar1.Update()
+    End Sub
+
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
+        ' The placeholders are written first, so when no cube is set the panels do not keep
+        ' the previous names.
+        Me.StatusBarPanelServer.Text = "(" & My.Resources.NoServer & ")"
+        Me.StatusBarPanelDatabase.Text = "(" & My.Resources.NoDatabase & ")"
+        Me.StatusBarPanelCube.Text = "(" & My.Resources.NoCube & ")"
+
+        Me.StatusBarPanelServer.ToolTipText = String.Empty
+        Me.StatusBarPanelDatabase.ToolTipText = String.Empty
+        Me.StatusBarPanelCube.ToolTipText = String.Empty
+
+        If Me.StatusBarPanelCube.SmallImage Is Nothing Then
+            Me.StatusBarPanelCube.SmallImage = Me.ImageList16.Images(34)
+        End If
+
+        ' Both CurrentPowerCube and its AnalysisCube must be set before the real names replace
+        ' the placeholders.
+        If Me.CurrentPowerCube IsNot Nothing AndAlso Me.CurrentPowerCube.AnalysisCube IsNot Nothing Then
+            Me.StatusBarPanelServer.Text = Me.CurrentPowerCube.AnalysisCube.ServerName.ToProper()
+            Me.StatusBarPanelDatabase.Text = Me.CurrentPowerCube.AnalysisCube.Database.ToString()
+            Me.StatusBarPanelCube.Text = Me.CurrentPowerCube.AnalysisCube.ToString()
+        End If
+    End Sub
+
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
+
+    End Sub
+#End Region
+
+#Region " Initialise Ribbon "
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        Dim mvarData As IDataObject
+
+        Try
+            Me.PMDXMenuCut.Enabled = (Me.PMDXEditor1.SelectedText.Length > 0)
+
+            Me.PMDXMenuCopy.Enabled = (Me.PMDXEditor1.SelectedText.Length > 0)
+
+            ' Paste starts disabled, so it stays disabled if the clipboard read further down
+            ' throws and the exception is swallowed.
+            Me.PMDXMenuPaste.Enabled = False
+
+            Me.PMDXMenuUndo.Enabled = Me.PMDXEditor1.Document.UndoRedo.CanUndo
+
+            Me.PMDXMenuRedo.Enabled = Me.PMDXEditor1.Document.UndoRedo.CanRedo
+
+            ' Whitespace-only search or replace text does not enable these commands. Replace
+            ' depends on ReplaceString, while Find and FindNext depend on FindString.
+            Me.PMDXMenuReplace.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.ReplaceString.Trim().Length > 0)
+
+            Me.PMDXMenuFind.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.FindString.Trim().Length > 0)
+
+            Me.PMDXMenuFindNext.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.FindString.Trim().Length > 0)
+
+            ' These two copy Replace's state, so they must be set after it.
+            Me.PMDXMenuReplaceNext.Enabled = Me.PMDXMenuReplace.Enabled
+
+            Me.PMDXMenuReplaceAll.Enabled = Me.PMDXMenuReplace.Enabled
+
+            mvarData = Clipboard.GetDataObject()
+
+            Me.PMDXMenuPaste.Enabled = mvarData.GetDataPresent(DataFormats.Text)
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+#End Region
+
+#End Region
+
+#Region " Public Methods "
+
+    Public Sub SetCursor(ByVal MyCursor As Cursor) Implements IStatusBar.SetCursor
+        Me.Cursor = MyCursor
+    End Sub
+
+#End Region
+
+#Region " Private Methods - Keyboard Routines "
+    ''' <summary>
+    ''' Enter accepts only while the OK command is enabled. The handlers get Nothing as sender,
+    ''' so they must not use it.
+    ''' </summary>
+    Private Sub OnME_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+        Dim mvarKey As Keys
+        Dim mvarIsReturn As Boolean
+        Dim mvarIsOther As Boolean
+
+        mvarKey = e.KeyCode
+        mvarIsReturn = (mvarKey = Keys.Return)
+
+        If mvarIsReturn Then
+            mvarIsOther = Not Me.PMDXMenuOk.Enabled
+            If mvarIsOther Then
+                Return
+            End If
+            Me.OnButtonOkClick(Nothing, EventArgs.Empty)
+        Else
+            mvarIsOther = (mvarKey = Keys.Escape)
+            If mvarIsOther Then
+                Me.OnButtonCancelClick(Nothing, EventArgs.Empty)
+            Else
+                mvarIsOther = (mvarKey = Keys.F1)
+                If mvarIsOther Then
+                    Me.OnButtonHelpClick(Nothing, EventArgs.Empty)
+                End If
+            End If
+        End If
+    End Sub
+
+#End Region
+
+#Region " Private Methods - Close Form "
+
+#Region " OnMeClosing "
+    Private Sub OnMeClosing(ByVal MySender As Object, ByVal e As CancelEventArgs)
+        Dim mvarMinimize As Boolean
+
+        Try
+            mvarMinimize = (Me.WindowState = FormWindowState.Minimized)
+
+            If mvarMinimize Then
+                Me.WindowState = FormWindowState.Normal
+            End If
+
+            Me.WindowState = FormWindowState.Minimized
+
+            ' The variable is reused here to mean "a tree exists"; the tree is disposed only
+            ' when one is set.
+            mvarMinimize = Not (Me.CurrentMarketingTree Is Nothing)
+            If mvarMinimize Then
+                Me.CurrentMarketingTree.Dispose()
+            End If
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+#End Region
+
+    Private Sub MenuHelp_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            Process.Start("http://docs.vendor.example/help/mdx-editor")
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,196 @@
+Imports System.Windows
+Imports System.Drawing.Drawing2D
+Imports System.ComponentModel
+
+Imports C1.Win.C1Input
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1FlexGrid
+
+Imports Cydalio.Common
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Olap.Data
+Imports Cydalio.OlapParser
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Solutions
+
+Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
+    Implements IStatusBar, IPivotTableEvents, ISuperToolTip, ILicense, IColorSchema, IImageList
+
+
+#Region "  Class Members  "
+
+    '5.8 Data source can be DB or other queries
+
+    Public Event Save As SaveObject
+
+#End Region
+
+#Region "Initializers"
+
+    ''' <summary>
+    ''' Opens on an existing pivot table, so IsNew stays False and the data source stays Nothing.
+    ''' </summary>
+    Friend Sub New(ByRef MyCaller As IPowerPanel, ByVal MySource As PivotTable)
+        MyBase.New()
+        InitializeComponent()
+
+        mvarCaller = MyCaller
+
+        'show toolsWindow
+        Me.ShowToolWindow(True)
+
+        Me.mvarPivotTable = MySource
+
+        'styles
+        Me.mvarPivotStyles = DirectCast(MySource.PivotStyles, PivotStyles)
+        ' A pivot table without PivotData leaves both PivotData and ParserBuilder as Nothing.
+        If Me.mvarPivotTable.PivotData IsNot Nothing Then
+            Me.mvarPivotData = DirectCast(MySource.PivotData, PivotData)
+            Me.mvarParserBuilder = DirectCast(MySource.ParserBuilder, OlapParser.ParserBuilder)
+        End If
+
+        AddHandler Me.SmartPanel.HeaderClick, AddressOf OnSmartPanelHeaderClick
+        AddHandler Me.SmartPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
+        AddHandler Me.SmartPanel.BusyClick, AddressOf OnSmartPanelBusyClick
+
+        ' InitializeMe runs before FirstPass is set, so during it FirstPass is still False.
+        Me.InitializeMe()
+
+        mvarFirstPass = True
+    End Sub
+
+    Friend Sub New(ByRef MyCaller As IPowerPanel, ByVal MySource As DataSource)
+        MyBase.New()
+        InitializeComponent()
+
+        mvarCaller = MyCaller
+
+        'tool window
+        Me.ShowToolWindow(True)
+
+        Me.mvarDataSource = MySource
+
+        AddHandler Me.SmartPanel.HeaderClick, AddressOf OnSmartPanelHeaderClick
+        AddHandler Me.SmartPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
+        AddHandler Me.SmartPanel.BusyClick, AddressOf OnSmartPanelBusyClick
+
+        Me.InitializeMe()
+
+        ' Set after InitializeMe, so InitializeMe still sees IsNew as False.
+        mvarIsNew = True
+        mvarFirstPass = True
+        mvarPivotData = Nothing
+        mvarParserBuilder = Nothing
+    End Sub
+
+#End Region
+
+#Region "Properties"
+
+    Public ReadOnly Property Caller() As IPowerPanel
+        Get
+            Return mvarCaller
+        End Get
+    End Property
+
+    Public ReadOnly Property IsSave() As Boolean
+        Get
+            Return mvarIsSave
+        End Get
+    End Property
+
+    '5.8 Data source property
+    Public Overridable ReadOnly Property DataSource() As DataSource
+        Get
+            Return mvarDataSource
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property IsNew() As Boolean
+        Get
+            Return mvarIsNew
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property DialogOk() As Boolean
+        Get
+            Return mvarDialogOk
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property PivotData() As PivotData
+        Get
+            Return mvarPivotData
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property ParserBuilder() As ParserBuilder
+        Get
+            Return mvarParserBuilder
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property Cube() As Cube
+        Get
+            ' DirectCast throws if Source is not a Cube; a Nothing source comes back as Nothing.
+            Return DirectCast(Me.PivotTable.Source, Cydalio.Connectors.Olap.Cube)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Builds the panel on first use with all children shown; later calls reuse it.
+    ''' </summary>
+    Public Overridable ReadOnly Property DimensionsSource() As DimOlapReport
+        Get
+            If Me.PowerPanel Is Nothing Then
+                Me.PowerPanel = New DimOlapReport(DimensionAreaEnum.Measures)
+                Me.PowerPanel.DisplayMode = DimensionDisplayMode.IncludeAllChildren
+
+            ElseIf Me.PowerPanel.Source Is Nothing Then
+                ' Cube is only set on an existing panel that has no Source; a panel just created
+                ' skips this.
+                Me.PowerPanel.Cube = Me.Cube
+            End If
+
+            ' The check is by reference, so Source is assigned only when it is a different object.
+            If Not Me.PowerPanel.Source Is Me.Source Then
+                Me.PowerPanel.Source = Me.Source
+            End If
+
+            ' Dock is set again on every call, not just at creation.
+            Me.PowerPanel.Dock = DockStyle.Fill
+
+            Return Me.PowerPanel
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Same pattern as DimensionsSource, but with no children shown. Cube is set whenever Source is
+    ''' empty, including on a panel just created.
+    ''' </summary>
+    Public ReadOnly Property MeasureSource() As DimOlapReport
+        Get
+            If Me.MeasuresPanel Is Nothing Then
+                Me.MeasuresPanel = New DimOlapReport(DimensionAreaEnum.Measures)
+                Me.MeasuresPanel.DisplayMode = DimensionDisplayMode.None
+            End If
+
+            If Me.MeasuresPanel.Source Is Nothing Then
+                Me.MeasuresPanel.Cube = Me.Cube
+            End If
+
+            If Me.MeasuresPanel.Source Is Nothing OrElse Not Me.MeasuresPanel.Source Is Me.Source Then
+                Me.MeasuresPanel.Source = Me.Source
+            End If
+
+            Me.MeasuresPanel.Dock = DockStyle.Fill
+
+            Return Me.MeasuresPanel
+        End Get
+    End Property
+
+#End Region
+
+End Class

@@ -1,0 +1,177 @@
+Imports C1.Win.C1Ribbon
+Imports Cydalio.Common
+Imports Cydalio.Common.ErrorInfo
+Imports Cydalio.ReportingServices
+Imports Cydalio.ReportingServices.Extension
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.Controls.Extension
+Imports System.Drawing.Printing
+
+Partial Public Class PowerMDXEditor
+    Inherits C1RibbonForm
+    Implements IStatusBar
+    Implements IPivotTableEvents
+    Implements ISuperToolTip
+    Implements ILicense
+    Implements IColorSchema
+    Implements IImageList
+
+#Region " Public Methods "
+    Public Sub OnPivotTableEvents(ByRef MySender As PivotTable, ByVal MyProperty As PivotTableEvents, ByRef MyData As Object) Implements IPivotTableEvents.OnPivotTableEvents
+        If MySender Is Nothing Then Exit Sub
+        If MySender.Parent Is Nothing Then Exit Sub
+        ' The exact type comparison rejects classes derived from SmartPanel, so their pivot
+        ' tables are ignored.
+        If MySender.Parent.GetType IsNot GetType(SmartPanel) Then Exit Sub
+        Dim mySmartPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
+        If String.IsNullOrEmpty(mySmartPanel.Name) Then Exit Sub
+
+        ' This first Select keeps the busy and error flags on the panel's first item. The
+        ' second Select below drives the status bar text, and for terminal states both blocks
+        ' update the progress.
+        Select Case MyProperty
+            Case PivotTableEvents.ViewStateExecuting
+                If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
+                    Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
+                    ' Only the first item of the panel carries the executing flag.
+                    If myPanel.Items.Count > 0 And Not myPanel.Items(0).IsExecuting Then
+                        myPanel.Items(0).IsExecuting = True
+                    End If
+                End If
+            ' For ExecuteCancelled, the second Select runs after this one and sets "Cancelling
+            ' query..." as busy, so that message overrides the reset done here.
+            Case PivotTableEvents.ViewStateCompleted, PivotTableEvents.ViewStateError, PivotTableEvents.ViewStateFailed, PivotTableEvents.ViewStateExecuteCancelled
+                If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
+                    Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
+                    If myPanel.Items.Count > 0 And myPanel.Items(0).IsExecuting Then
+                        myPanel.Items(0).IsExecuting = False
+                    End If
+                End If
+                If MyProperty = PivotTableEvents.ViewStateError Then
+                    ' The exact type test skips subclasses of ApplicationError, so only an
+                    ' exact ApplicationError is stored on the panel. TryCast in the second
+                    ' Select still shows derived errors to the user.
+                    If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
+                        If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
+                            Dim myErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
+                            myErrorPanel.Items(0).ErrorData = MyData
+                            If myErrorPanel.Items.Count > 0 AndAlso Not myErrorPanel.Items(0).HasError Then
+                                myErrorPanel.Items(0).HasError = True
+                            End If
+                        End If
+                    End If
+                End If
+                SetPanelProgress(ProcessingLabel, False)
+        End Select
+
+        Select Case MyProperty
+            Case PivotTableEvents.ViewStateParsing
+                SetPanelProgress("Analyzing query...", True)
+            Case PivotTableEvents.ViewStateExecuting
+                SetPanelProgress("Executing query...", True)
+            Case PivotTableEvents.ViewStateExecuted
+                SetPanelProgress("Displaying...", True)
+            Case PivotTableEvents.ViewStateDisplayed
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.ViewStateCompleted
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.ViewStateError
+                If MyData IsNot Nothing Then
+                    Dim myError As ApplicationError = TryCast(MyData, ApplicationError)
+                    If myError IsNot Nothing AndAlso Not String.IsNullOrEmpty(myError.Message) Then
+                        ' The message box is modal, so the progress reset below runs only
+                        ' after the user closes it.
+                        MessageBox.Show(myError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    End If
+                End If
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.ViewStateFailed
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.ViewStateExecuteCancelled
+                SetPanelProgress("Cancelling query...", True)
+            Case PivotTableEvents.Verifying
+                SetPanelProgress("Running Segmentation Analysis...", True)
+            Case PivotTableEvents.Verified
+                SetPanelProgress("Running Segmentation Analysis...", True)
+            Case PivotTableEvents.VerifyReset
+                SetPanelProgress("Removing Segmentation Analysis...", True)
+            Case PivotTableEvents.Calculate
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.NestedMeasureSeparating
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.NestedMeasureSeparated
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.FontChanged
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.DistributionAnalysis
+                SetPanelProgress("Running Distribution Analysis...", True)
+            Case PivotTableEvents.ViewStateDisposed
+                SetPanelProgress(ProcessingLabel, False)
+            Case PivotTableEvents.PanelDisposing
+                SetPanelProgress(ProcessingLabel, False)
+        End Select
+    End Sub
+
+    Private Sub OnMdxEditorDragOver(ByVal sender As Object, ByVal e As DragEventArgs)
+        Dim _Str As String() = e.Data.GetFormats()
+        ' The field is reset on every drag-over, so it only ever holds the format name from
+        ' the most recent drag.
+        mvarDragItem = String.Empty
+        e.Effect = DragDropEffects.None
+        ' A drop is accepted only if the data offers exactly one format and that format is the
+        ' full type name of a supported OLAP object. Data with several formats is refused.
+        If _Str IsNot Nothing AndAlso _Str.Length = 1 Then
+            For i As Integer = _Str.GetLowerBound(0) To _Str.GetUpperBound(0)
+                mvarDragItem = mvarDragItem & _Str(i)
+            Next
+            Select Case mvarDragItem
+                Case GetType(Cydalio.Connectors.Olap.Cube).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.Dimension).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.Hierarchy).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.Level).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.Member).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.Measure).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.CalculatedMember).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.CalculatedSet).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.NamedSet).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case GetType(Cydalio.Connectors.Olap.PivotQueryFunction).FullName
+                    e.Effect = DragDropEffects.Copy
+                Case Else
+                    e.Effect = DragDropEffects.None
+            End Select
+        End If
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Inserts at the start of the selection without replacing the selected text, which ends up
+    ''' after the insert. For example, with "SELECT  FROM" and SelectionStart 7, "[Measures]"
+    ''' gives "SELECT [Measures] FROM".
+    ''' </summary>
+    Private Sub InsertString(ByVal MyText As String)
+        ' Nothing or an empty string leaves the box unchanged.
+        If String.IsNullOrEmpty(MyText) Then Exit Sub
+        Dim _startIndex As Integer = Me.TextBoxMDX.SelectionStart
+        ' SelectionStart lies between 0 and the text length, so both Substring calls stay in
+        ' range.
+        Dim _remainingText As String = Me.TextBoxMDX.Text.Substring(_startIndex)
+        ' Each of these three assignments to Text can raise TextChanged, including for the
+        ' partial text.
+        Me.TextBoxMDX.Text = Me.TextBoxMDX.Text.Substring(0, _startIndex)
+        Me.TextBoxMDX.Text = Me.TextBoxMDX.Text & MyText
+        Me.TextBoxMDX.Text = Me.TextBoxMDX.Text & _remainingText
+    End Sub
+End Class

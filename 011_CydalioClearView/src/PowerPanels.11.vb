@@ -1,0 +1,35 @@
+Imports Cydalio.CommonNet2
+Imports Cydalio.DBServer.DBServer
+Imports Cydalio.Solutions.Catalog
+Imports Cydalio.Solutions.Common
+Imports C1.C1Excel
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1Command
+Imports C1.Win.C1Chart
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Common
+Imports Cydalio.Win.Connection
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Win.OLAP
+Imports C1FlexGridPrinter
+Imports System.Xml.XPath
+Imports Cydalio.Win.SQL
+Imports Cydalio.BIAnalysis.Source
+Imports Cydalio.BIAnalysis.Repositories.Portal
+Imports Cydalio.Win.Controls.Designers
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Win.Controls.Designers.Segmentation
+Imports Cydalio.BIAnalysis.Pivot
+Imports C1.Win.C1Report
+Imports Cydalio.Win.OLAP.Source
+Partial Public Class PowerPanels
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IRankTrendTableEvents
+    Implements IPowerPanel
+    Implements ISegmentationControlEvents
+    Implements ISQLTableEvents
+
+End Class

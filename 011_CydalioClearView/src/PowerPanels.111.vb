@@ -1,0 +1,191 @@
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1Ribbon
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerPanels
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents, IDistributionAnalysisEvents,
+    IDAXTableEvents, IRankTrendTableEvents, IPowerPanel, ISegmentationControlEvents, ISQLTableEvents
+
+    Private Sub InitialisePivotTableStyles()
+
+        Dim ItmPivotTableStyle As IPivotTableStyle
+        Dim MyStyle As CellStyle
+        Dim MyMenuString As String
+        Dim MyString2 As String
+
+        LoadPivotTableStyles()
+        ItmPivotTableStyle = CType(IPivotTable, IPivotTableStyle)
+        ' The groups are disabled before the early return so the ribbon cannot edit a style
+        ' when there is no table style to apply it to.
+        RCBPivotTableStyles.Enabled = Not ItmPivotTableStyle Is Nothing
+        RibbonGroupFont.Enabled = Not ItmPivotTableStyle Is Nothing
+        RibbonGroupAlignment.Enabled = Not ItmPivotTableStyle Is Nothing
+        RibbonGroupBorders.Enabled = Not ItmPivotTableStyle Is Nothing
+        If ItmPivotTableStyle Is Nothing Then Return
+
+        MyStyle = Nothing
+        MyMenuString = String.Empty
+
+        If Not RCBPivotTableStyles.SelectedItem Is Nothing Then
+            MyStyle = CType(ItmPivotTableStyle.Item(RCBPivotTableStyles.SelectedItem.Text), CellStyle)
+            If Not MyStyle Is Nothing Then
+                MyMenuString = ItmPivotTableStyle.GetDescription(RCBPivotTableStyles.SelectedItem.Text)
+            End If
+        End If
+
+        ' Falls back to the default style when nothing is selected or the selected name has no
+        ' style.
+        If MyStyle Is Nothing Then
+            RCBPivotTableStyles.SelectedValue = PivotTableStyles.Default
+            MyStyle = CType(ItmPivotTableStyle.Item(RCBPivotTableStyles.SelectedItem.Text), CellStyle)
+            If Not MyStyle Is Nothing Then
+                MyMenuString = ItmPivotTableStyle.GetDescription(RCBPivotTableStyles.SelectedItem.Text)
+            End If
+        End If
+
+        ' Stays "(none)" when no style was found or its description is empty.
+        RCBPivotTableStyles.Text = "(none)"
+
+        If Not MyStyle Is Nothing Then
+            If Not String.IsNullOrEmpty(MyMenuString) Then
+                MyString2 = MyMenuString
+                ' Long descriptions are cut to 20 characters plus "...", so a 25-character
+                ' description shows as 23 characters.
+                If MyString2.Length > 20 Then
+                    RCBPivotTableStyles.Text = String.Concat(MyString2.Substring(0, Math.Min(20, MyString2.Length)), "...")
+                Else
+                    RCBPivotTableStyles.Text = MyMenuString
+                End If
+            End If
+            ResetStyle(MyStyle)
+        End If
+    End Sub
+
+    Private Sub ResetStyle(MyStyle As CellStyle)
+
+        If MyStyle Is Nothing Then Return
+        ' Raised before any control is touched so the font and style handlers return early
+        ' instead of writing the half-loaded values back into the style.
+        mvarStyleFieldChanged = True
+
+        Try
+            RCBFontNames.Text = MyStyle.Font.Name
+            ' The size is shown as a whole number, and CInt rounds half to even, so 10.5 shows
+            ' as 10 and 11.5 as 12.
+            RCBFontSize.Text = CStr(CInt(MyStyle.Font.Size))
+            ToolBarButtonBoldText.Checked = MyStyle.Font.Bold
+            ToolBarButtonItalicText.Checked = MyStyle.Font.Italic
+            ToolBarButtonUnderlineText.Checked = MyStyle.Font.Underline
+            RCBTextColor.Color = MyStyle.ForeColor
+            RCBBackColor.Color = MyStyle.BackColor
+            ' Setting DefaultColor too makes the picker's default choice the style's current
+            ' colour.
+            RCBTextColor.DefaultColor = MyStyle.ForeColor
+            RCBBackColor.DefaultColor = MyStyle.BackColor
+            ToggleButtonEffectsPlain.Checked = MyStyle.TextEffect = TextEffectEnum.Flat
+            ToggleButtonEffectsInset.Checked = MyStyle.TextEffect = TextEffectEnum.Inset
+            ToggleButtonEffectsRaised.Checked = MyStyle.TextEffect = TextEffectEnum.Raised
+            RCBBorderColor.Color = MyStyle.Border.Color
+            RCBBorderColor.DefaultColor = MyStyle.Border.Color
+            RbtnTextLeft.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Near
+            RbtnTextCenter.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Center
+            RbtnTextRight.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Far
+            RbtnTextTop.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Near
+            RbtnTextMiddle.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Center
+            RbtnTextBottom.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Far
+            RBBorderNone.Checked = MyStyle.Border.Style = BorderStyleEnum.None
+            RBBorderDotted.Checked = MyStyle.Border.Style = BorderStyleEnum.Dotted
+            RBBorderDouble.Checked = MyStyle.Border.Style = BorderStyleEnum.Double
+            RBBorderFillet.Checked = MyStyle.Border.Style = BorderStyleEnum.Fillet
+            RBBorderFlat.Checked = MyStyle.Border.Style = BorderStyleEnum.Flat
+            RBBorderGroove.Checked = MyStyle.Border.Style = BorderStyleEnum.Groove
+            RBBorderInset.Checked = MyStyle.Border.Style = BorderStyleEnum.Inset
+            RBBorderRaised.Checked = MyStyle.Border.Style = BorderStyleEnum.Raised
+            RBBorderDirectionBoth.Checked = MyStyle.Border.Direction = BorderDirEnum.Both
+            RBBorderDirectionHorizontal.Checked = MyStyle.Border.Direction = BorderDirEnum.Horizontal
+            RBBorderDirectionVertical.Checked = MyStyle.Border.Direction = BorderDirEnum.Vertical
+        Catch Excep As System.Exception
+        End Try
+
+        ' Always reached because the catch above swallows every error. If a property throws,
+        ' the later controls keep their old state but the handlers are still re-enabled.
+        mvarStyleFieldChanged = False
+    End Sub
+
+    Private Sub OnPivotTableStyleChanged(MyStyle As CellStyle)
+
+        Dim ItmPivotTableStyle As IPivotTableStyle
+
+        ItmPivotTableStyle = CType(IPivotTable, IPivotTableStyle)
+        If ItmPivotTableStyle Is Nothing Then Return
+
+        ItmPivotTableStyle.Style = MyStyle
+    End Sub
+
+    Private Sub OnRCBFontNamesChanged(
+    ByVal MySender As System.Object,
+    ByVal e As System.EventArgs)
+
+        Dim MyFont As System.Drawing.Font
+
+        ' These guards also return while mvarFirstPass is set.
+        If mvarStyleFieldChanged Then Return
+        If mvarFirstPass Then Return
+
+        Try
+            Dim MyStyle As CellStyle
+
+            MyStyle = CType(PivotStyleField, CellStyle)
+            If MyStyle Is Nothing Then Return
+
+            ' CSng throws on a blank or non-numeric size. The catch then leaves the style's
+            ' font unchanged.
+            MyFont = New System.Drawing.Font(RCBFontNames.Text,
+                CSng(RCBFontSize.Text), GraphicsUnit.Point)
+            MyStyle.Font = MyFont
+            ' The changed style is assigned back to the table's Style.
+            OnPivotTableStyleChanged(MyStyle)
+        Catch Excep As System.Exception
+        End Try
+    End Sub
+
+    Private Sub OnRBBoldItalicUnderline(
+     ByVal sender As System.Object,
+     ByVal e As System.EventArgs)
+
+        Dim MyFont As System.Drawing.Font
+
+        If mvarStyleFieldChanged Then Return
+        If mvarFirstPass Then Return
+
+        Try
+            Dim MyStyle As CellStyle
+
+            MyStyle = CType(PivotStyleField, CellStyle)
+            If MyStyle Is Nothing Then Return
+
+            ' Only the first checked button in this order takes effect. With Bold and Italic
+            ' both checked the font becomes Bold only, and Underline is ignored whenever Bold
+            ' or Italic is checked.
+            Select Case True
+                Case ToolBarButtonBoldText.Checked
+                    ' This Font constructor keeps the family and size of the current font and
+                    ' replaces only its style.
+                    MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Bold)
+                Case ToolBarButtonItalicText.Checked
+                    MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Italic)
+                Case ToolBarButtonUnderlineText.Checked
+                    MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Underline)
+                Case Else
+                    MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Regular)
+            End Select
+
+            MyStyle.Font = MyFont
+            OnPivotTableStyleChanged(MyStyle)
+        Catch Excep As System.Exception
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,291 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports Cydalio.Common.Constants
+Imports Cydalio.Win.Controls
+Imports Lormetro.Core
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+#Region "Declarations"
+
+#Region "Properties"
+
+#Region "Source Properties"
+
+#Region "MetaDataItems"
+
+#End Region
+
+
+#End Region
+
+#Region "Settings"
+
+#End Region
+
+#End Region
+
+
+#End Region
+
+#Region "Methods"
+
+#Region "Main"
+    Private Sub PrepareLicenceMenus()
+
+        Dim mFeaturesTimeTrail As KeyActivationData
+        Dim mFeaturesTimeTrailDays As Integer
+        Dim dt As Date
+        Dim mFeaturesTimeTrailDate As Date
+        Dim mDiff As TimeSpan
+
+        ' The licence ribbon shows only while the product is not activated, and the help ribbon
+        ' follows the same state.
+        Me.RBLicense.Visible = Not IsActivated()
+
+        If Me.RBLicense.Visible Then
+
+            Me.Ribbon356Help.Visible = True
+
+            mFeaturesTimeTrail = GetKeyActivationData()
+
+            ' With no key data the caption keeps whatever text it already had.
+            If mFeaturesTimeTrail IsNot Nothing Then
+                dt = Now
+                mFeaturesTimeTrailDate = dt.Date
+                ' Today's date is taken at midnight so the count stays the same all day. For
+                ' example, a KeyEndDate three days after today gives 3, and Days drops any part
+                ' day.
+                mDiff = mFeaturesTimeTrail.KeyEndDate.Subtract(mFeaturesTimeTrailDate)
+                mFeaturesTimeTrailDays = mDiff.Days
+                Me.RPFeaturesTimeTrialDate.Text = (mFeaturesTimeTrailDays.ToString & " days left")
+            End If
+
+        Else
+
+            Me.Ribbon356Help.Visible = False
+
+        End If
+
+    End Sub
+
+#End Region
+
+
+#End Region
+
+
+#Region "Form Control Events"
+
+#Region "Main"
+
+    Private Sub RBActivatePowerPanel_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        Dim mFeaturesTimeTrail As KeyActivationData
+        Dim mFeaturesTimeTrailDays As Integer
+        Dim dt As Date
+        Dim mFeaturesTimeTrailDate As Date
+        Dim mDiff As TimeSpan
+
+        ' Key information is retrieved before IsActivated is checked, so the ribbons reflect the
+        ' key as it stands after this click.
+        RetrieveKeyInformation()
+
+        Me.RBLicense.Visible = Not IsActivated()
+
+        If Me.RBLicense.Visible Then
+
+            Me.Ribbon356Help.Visible = True
+
+            mFeaturesTimeTrail = GetKeyActivationData()
+
+            ' The days-left caption is refreshed here the same way as in PrepareLicenceMenus.
+            If mFeaturesTimeTrail IsNot Nothing Then
+                dt = Now
+                mFeaturesTimeTrailDate = dt.Date
+                mDiff = mFeaturesTimeTrail.KeyEndDate.Subtract(mFeaturesTimeTrailDate)
+                mFeaturesTimeTrailDays = mDiff.Days
+                Me.RPFeaturesTimeTrialDate.Text = (mFeaturesTimeTrailDays.ToString & " days left")
+            End If
+
+        Else
+
+            Me.Ribbon356Help.Visible = False
+
+        End If
+
+    End Sub
+
+#End Region
+
+#End Region
+
+
+#Region "Events Table Controls"
+
+
+    ''' <summary>
+    ''' Each page is built only while its source is Nothing, so a second call adds no duplicate
+    ''' controls.
+    ''' </summary>
+    Private Sub PrepareNavigationPages()
+
+        ' The Fill dock is set before the control joins its page, so it sizes to the page at once.
+        If Me.SolutionsSource Is Nothing Then
+
+            Me.SolutionsSource = New SolutionSource(CType(Me, IPowerPanel))
+
+            Me.SolutionsSource.Dock = DockStyle.Fill
+
+            Me.SolutionsNE.Controls.Add(Me.SolutionsSource)
+
+            Me.SolutionsNE.Button.Image = Me.LargeImageList.Images(23)
+            Me.SolutionsNE.Button.SmallImage = Me.SmallImageList.Images(23)
+            Me.SolutionsNE.Button.Text = CaptionSolutions
+            Me.SolutionsNE.Button.ToolTipText = CaptionSolutions
+
+            Me.SolutionsSource.Initialise()
+
+        End If
+
+        If Me.ReportServersSource Is Nothing Then
+
+            Me.ReportServersSource = New RSSource(CType(Me, IPowerPanel))
+
+            Me.ReportServersSource.Dock = DockStyle.Fill
+
+            Me.ReportServersNE.Controls.Add(Me.ReportServersSource)
+
+            Me.ReportServersNE.Button.Image = Me.LargeImageList.Images(6)
+            Me.ReportServersNE.Button.SmallImage = Me.SmallImageList.Images(107)
+            Me.ReportServersNE.Button.Text = CaptionReportServers
+            Me.ReportServersNE.Button.ToolTipText = CaptionReportServers
+
+            Me.ReportServersSource.Initialise()
+
+        End If
+
+        If Me.RepositoriesSource Is Nothing Then
+
+            Me.RepositoriesSource = New RepositorySource(CType(Me, IPowerPanel))
+
+            Me.RepositoriesSource.Dock = DockStyle.Fill
+
+            Me.RepositoriesNE.Controls.Add(Me.RepositoriesSource)
+
+            Me.RepositoriesNE.Button.Image = Me.LargeImageList.Images(25)
+            Me.RepositoriesNE.Button.SmallImage = Me.SmallImageList.Images(1)
+            Me.RepositoriesNE.Button.Text = CaptionRepositories
+            Me.RepositoriesNE.Button.ToolTipText = CaptionRepositories
+
+        End If
+
+    End Sub
+
+#Region "Event Table Controls"
+
+#Region "ObjectExplorer"
+    Private Sub ObjectExplorer_CollapseButtonClick(ByVal sender As Object, ByVal e As CancelEventArgs)
+
+        Me.ReportServerExplorer.Collapsed = Not Me.ObjectExplorer.Collapsed
+
+        ' The first matching page wins. If no known page is selected, the collapsed caption keeps
+        ' its old text.
+        Select Case True
+            Case Me.ObjectExplorer.SelectedElement Is Me.SolutionsNE
+                Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionSolutions
+            Case Me.ObjectExplorer.SelectedElement Is Me.ReportServersNE
+                Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionReportServers
+            Case Me.ObjectExplorer.SelectedElement Is Me.RepositoriesNE
+                Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionRepositories
+        End Select
+
+    End Sub
+#End Region
+#End Region
+
+
+#End Region
+
+#Region "Shared Methods"
+
+
+    ''' <summary>
+    ''' The constructor is private, so every instance is created through this factory.
+    ''' </summary>
+    Public Shared Function CreateInstance(ByVal MyCmdArgs() As String, Optional ByVal MyLicenseEnum As LicenseEnum = LicenseEnum.License) As PowerPanels
+
+        Return New PowerPanels(MyCmdArgs, MyLicenseEnum)
+
+    End Function
+
+
+#End Region
+
+#Region "Constructor"
+
+    Private Sub New(ByVal MyCmdArgs() As String, Optional ByVal MyLicenseEnum As LicenseEnum = LicenseEnum.License)
+
+        ' Both flags stay True for the whole constructor and are cleared only after setup ends.
+        mvarFirstPass = True
+        mvarIsStartup = True
+
+        Me.Cursor = Cursors.WaitCursor
+
+        Dim mAssembly As Assembly = Assembly.GetExecutingAssembly()
+        ' GetManifestResourceStream returns Nothing when no embedded resource has exactly this
+        ' name.
+        Dim mStream As Stream = mAssembly.GetManifestResourceStream("PowerPanels.png")
+        Dim mBitmap As New Bitmap(mStream)
+        Dim mSplashScreen As New SplashScreen(mBitmap)
+
+        Thread.Sleep(200)
+
+        InitializeComponent()
+
+        Me.Text = "PowerPanels"
+
+        ToolStripManager.Renderer = New Office2007Renderer.Silver2010.Office2007Renderer()
+
+        mvarLanguage = LanguageEnum.English
+        mvarLicense = LicenseEnum.Trial
+
+        ' This runs after InitializeComponent because it uses the designer-created pages and image
+        ' lists.
+        Me.PrepareNavigationPages()
+
+        Me.InitialiseNewDashboardButtons(Me.RBNewDashboard)
+
+        mvarCmdArgs = MyCmdArgs
+
+        ' The splash stays up until the pages and dashboard buttons are ready.
+        mSplashScreen.Close()
+
+        Me.Cursor = Cursors.Default
+
+        mvarFirstPass = False
+        mvarIsStartup = False
+
+    End Sub
+
+#End Region
+
+#Region "Properties"
+
+
+    Public ReadOnly Property KeyData() As KeyActivationData
+        Get
+            Return mvarKeyData
+        End Get
+    End Property
+
+
+
+#End Region
+
+
+
+End Class

@@ -1,0 +1,62 @@
+Imports Cydalio.Win.OLAP
+Imports C1.Win.C1Command
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.Controls
+Imports Cydalio.WebServer
+Imports Cydalio.Win.Connection
+Imports Cydalio.ODBC
+Imports Cydalio.Common
+Imports Cydalio.ReportingServices
+Imports Cydalio.OlapServer
+Imports Lormetro.Windows
+Imports Cydalio.Win.Domains
+Imports Cydalio.Win
+Imports C1.C1Report
+Imports Lormetro.Core
+Imports Cydalio.Win.OLAP.Data
+Imports Lormetro.Domains
+Imports Lormetro.Drivers.TSql
+Imports Cydalio.Win.Connection.WebServer
+Imports Cydalio.Win.Security
+Imports Cydalio.Win.OLAP.Formulas
+Imports Cydalio.Win.OLAP.FormulaConverter
+Imports Cydalio.Win.SQL
+Imports Lormetro.Drivers.DMDelivery
+Imports Cydalio.Win.DocumentGallery
+Imports C1.Win.C1InputPanel
+Imports C1.Win.C1SuperTooltip
+Imports Cydalio.Win.OLAP.CSharp.CellControls
+Imports Cydalio.Solutions
+Imports Cydalio.DBServer
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Chart3D
+Imports C1.C1Excel
+Imports PowerPanels.Repositories
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.Core
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.BIAnalysis.Prediction
+Imports Cydalio.BIAnalysis.Script
+Imports Cydalio.BIAnalysis.Tools
+Imports Cydalio.Win.Extensibility
+Imports Microsoft.Office.Interop
+Imports PowerPanels.Extensibility
+Imports System.DirectoryServices
+Imports Cydalio.Win.OLAP.CSharp
+Imports PowerPanels.PowerUsers
+Imports Cydalio.Win.OLAP.DataControls
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents
+    Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+    Implements IPowerPanel
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements Cydalio.Win.OLAP.ISQLTableEvents
+
+
+End Class

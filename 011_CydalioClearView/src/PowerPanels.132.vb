@@ -1,0 +1,291 @@
+Option Strict Off
+
+#Region "Imports"
+Imports Cydalio.Common.Constants
+#End Region
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents
+    Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+    Implements IPowerPanel
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements Cydalio.Win.OLAP.ISQLTableEvents
+
+#Region "Query History"
+    Private Sub OnHistoryClick(ByVal MySender As System.Object, ByVal e As EventArgs)
+
+        Dim strMenuName As String
+
+        If MySender Is Nothing Then Exit Sub
+
+        Dim objDocument As Cydalio.Solutions.IQueryHistory = Nothing
+
+        ' The first non-null source wins, in the order Segmentation, TVAM, KPI, so only one
+        ' history is navigated even when several are loaded.
+        Select Case True
+            Case Me.SegmentationManager IsNot Nothing
+                'Segmentation Analysis History
+                objDocument = CType(Me.SegmentationManager, Cydalio.Solutions.IQueryHistory)
+            Case Me.TVAMColorCoding IsNot Nothing
+                'TVAM History
+                objDocument = CType(Me.TVAMColorCoding, Cydalio.Solutions.IQueryHistory)
+            Case Me.KPIBenchmarking IsNot Nothing
+                objDocument = CType(Me.KPIBenchmarking, Cydalio.Solutions.IQueryHistory)
+        End Select
+
+        If objDocument IsNot Nothing Then
+            Select Case True
+                ' Identity match against the ribbon's own buttons is tried first.
+                Case MySender Is btnHistoryPrevious
+                    objDocument.GoPrevious()
+                Case MySender Is btnHistoryNext
+                    objDocument.GoNext()
+                Case MySender Is btnHistoryFirst
+                    objDocument.GoFirst()
+                Case MySender Is btnHistoryLast
+                    objDocument.GoLast()
+                ' Fallback for a different RibbonButton instance that carries the same Name as a
+                ' history button. The type test is exact, so subclasses of RibbonButton fall
+                ' through and do nothing.
+                Case MySender.GetType Is GetType(C1.Win.C1Ribbon.RibbonButton)
+                    strMenuName = CType(MySender, C1.Win.C1Ribbon.RibbonButton).Name
+
+                    Select Case strMenuName
+                        Case btnHistoryPrevious.Name
+                            objDocument.GoPrevious()
+                        Case btnHistoryNext.Name
+                            objDocument.GoNext()
+                        Case btnHistoryFirst.Name
+                            objDocument.GoFirst()
+                        Case btnHistoryLast.Name
+                            objDocument.GoLast()
+                    End Select
+            End Select
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' All four buttons are disabled first so they stay disabled when no history source is loaded.
+    ''' </summary>
+    Private Sub SetHistoryIcons(MyCurrentDocument As Cydalio.Win.OLAP.Source.IBaseDocument)
+        btnHistoryPrevious.Enabled = False
+        btnHistoryNext.Enabled = False
+        btnHistoryFirst.Enabled = False
+        btnHistoryLast.Enabled = False
+
+        Dim objDocument As Cydalio.Solutions.IQueryHistory = Nothing
+
+        ' Same priority order as OnHistoryClick, so the enabled buttons match the history that a
+        ' click would navigate.
+        Select Case True
+            Case Me.SegmentationManager IsNot Nothing
+                'Segmentation Analysis History
+                objDocument = CType(Me.SegmentationManager, Cydalio.Solutions.IQueryHistory)
+            Case Me.TVAMColorCoding IsNot Nothing
+                'TVAM History
+                objDocument = CType(Me.TVAMColorCoding, Cydalio.Solutions.IQueryHistory)
+            Case Me.KPIBenchmarking IsNot Nothing
+                objDocument = CType(Me.KPIBenchmarking, Cydalio.Solutions.IQueryHistory)
+        End Select
+
+        If objDocument IsNot Nothing Then
+            btnHistoryPrevious.Enabled = objDocument.CanGoPrevious
+            btnHistoryNext.Enabled = objDocument.CanGoNext
+            btnHistoryFirst.Enabled = objDocument.CanGoFirst
+            btnHistoryLast.Enabled = objDocument.CanGoLast
+        End If
+    End Sub
+#End Region
+
+#Region "Operations"
+#Region "Color Schema"
+
+    ''' <summary>
+    ''' Color schema property. When is set it will change automatically the standard colors of all the 
+    ''' components of system. 
+    ''' </summary>
+    ''' <value>Choosen color schema</value>
+    ''' <returns>Actual color schema</returns>
+    Public Property ColorSchema() As ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+        Get
+
+            ' Any unlisted visual style reads back as Office2007Blue, and Custom is never
+            ' returned.
+            Select Case Me.VisualStyle
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Black
+                    Return ColorSchemaEnum.Office2007Black
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Blue
+                    Return ColorSchemaEnum.Office2007Blue
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Silver
+                    Return ColorSchemaEnum.Office2007Silver
+                Case C1.Win.C1Ribbon.VisualStyle.Office2010Black
+                    Return ColorSchemaEnum.Office2010Black
+                Case C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+                    Return ColorSchemaEnum.Office2010Blue
+                Case C1.Win.C1Ribbon.VisualStyle.Office2010Silver
+                    Return ColorSchemaEnum.Office2010Silver
+                Case C1.Win.C1Ribbon.VisualStyle.Windows7
+                    Return ColorSchemaEnum.Windows7
+                Case Else
+                    Return ColorSchemaEnum.Office2007Blue
+            End Select
+
+        End Get
+        Set(ByVal MyValue As ColorSchemaEnum)
+
+            ' The comparison goes through the getter. Custom never equals the current value, so
+            ' setting Custom always runs the full update.
+            If MyValue <> Me.ColorSchema Then
+
+                ' An exception in any step skips all later steps and is discarded. Components
+                ' after the failing step keep the old scheme.
+                Try
+                    Select Case MyValue
+                        ' Custom maps to Office2007Blue here, so from this point Me.ColorSchema
+                        ' reads Office2007Blue while MyValue still holds Custom.
+                        Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Custom
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
+                        Case ColorSchemaEnum.Office2007Black
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Black
+                        Case ColorSchemaEnum.Office2007Silver
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Silver
+                        Case ColorSchemaEnum.Office2010Blue
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
+                        Case ColorSchemaEnum.Office2010Silver
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Silver
+                        Case ColorSchemaEnum.Office2010Black
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Black
+                        Case ColorSchemaEnum.Windows7
+                            Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Windows7
+                    End Select
+
+                    Select Case MyValue
+                        Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Custom
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
+                        Case ColorSchemaEnum.Office2007Black
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
+                        Case ColorSchemaEnum.Office2007Silver
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
+                        Case ColorSchemaEnum.Office2010Blue
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Blue
+                        Case ColorSchemaEnum.Office2010Silver
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
+                        Case ColorSchemaEnum.Office2010Black
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Black
+                        Case ColorSchemaEnum.Windows7
+                            ' Windows7 has its own ribbon style, but the docking tabs use
+                            ' Office2010Silver for it.
+                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
+                    End Select
+
+                    dckMainTabs.Font = New Font("Trebuchet MS", 12.0F, FontStyle.Bold, GraphicsUnit.Point, CType(238, Byte))
+
+                    If dckDocuments.TabPages.Count > 0 Then
+                        For Each tabPage As C1.Win.C1Command.C1DockingTabPage In dckDocuments.TabPages
+                            ' Only tab pages whose type implements IColorSchema get the new value.
+                            ' The lookup is by the interface's full name.
+                            Dim tabInterface As Type = tabPage.GetType.GetInterface(GetType(Cydalio.Common.IColorSchema).FullName)
+
+                            If tabInterface IsNot Nothing AndAlso tabInterface.IsInterface Then
+                                CType(tabPage, Cydalio.Common.IColorSchema).ColorSchema = MyValue
+                            End If
+                        Next
+                    End If
+
+                    If Me.CubeObjectsExplorer IsNot Nothing Then Me.CubeObjectsExplorer.RefreshColors()
+                    If Me.FilterExplorer IsNot Nothing Then Me.FilterExplorer.RefreshColors()
+                    If Me.ConditionalExplorer IsNot Nothing Then Me.ConditionalExplorer.RefreshColors()
+
+                    If m_PivotGraph IsNot Nothing Then
+                        m_PivotGraph.ChartStyle = Cydalio.Win.Charts.ChartStyleDictionnary.GetChartStyle(MyValue)
+                        m_PivotGraph.Refresh()
+                    End If
+
+                    If Me.SegmentationExplorer IsNot Nothing Then Me.SegmentationExplorer.RefreshColors()
+                    ' Components given Me.ColorSchema receive the mapped value, and those given
+                    ' MyValue receive the requested one. With Custom, the first group gets
+                    ' Office2007Blue and the second gets Custom.
+                    If Me.DistributionExplorer IsNot Nothing Then Me.DistributionExplorer.ColorSchema = Me.ColorSchema
+                    If m_StatusPanel IsNot Nothing Then m_StatusPanel.ColorSchema = Me.ColorSchema
+                    If m_StartPage IsNot Nothing Then m_StartPage.ColorSchema = MyValue
+                    If m_KPIBrowser IsNot Nothing Then m_KPIBrowser.ColorSchema = Me.ColorSchema
+                    If m_FunctionsExplorer IsNot Nothing Then m_FunctionsExplorer.RefreshColors()
+                    If m_ReportingServicesExplorer IsNot Nothing Then m_ReportingServicesExplorer.ColorSchema = MyValue
+                    If m_SolutionExplorer IsNot Nothing Then m_SolutionExplorer.ColorSchema = MyValue
+                    If m_DataSourceExplorer IsNot Nothing Then m_DataSourceExplorer.ColorSchema = MyValue
+
+                    ' ToolStripManager.Renderer is process-wide and affects every ToolStrip that
+                    ' uses the manager render mode, including those on other forms. Custom falls
+                    ' under the blue case because the getter reads Office2007Blue.
+                    Select Case Me.ColorSchema
+                        Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue, ColorSchemaEnum.Custom
+                            ToolStripManager.Renderer = New Cydalio.Win.Controls.Office2007Renderer.Office2007Renderer
+                        Case ColorSchemaEnum.Office2007Silver, ColorSchemaEnum.Office2010Silver
+                            ToolStripManager.Renderer = New Cydalio.Win.Controls.Office2007Renderer.Silver2010.Office2007Renderer
+                        Case ColorSchemaEnum.Office2007Black, ColorSchemaEnum.Office2010Black
+                            ToolStripManager.Renderer = New Cydalio.Win.Controls.Office2007Renderer.Black2010.Office2007Renderer
+                        Case ColorSchemaEnum.Windows7
+                            ToolStripManager.Renderer = New Cydalio.Win.Controls.Office2007Renderer.Office2007Renderer
+                    End Select
+
+                    If m_SuperTooltip IsNot Nothing Then
+
+                        ' Windows7 has no case here, so the tooltip keeps its previous colours.
+                        ' Custom reads as Office2007Blue and gets the blue style.
+                        Select Case Me.ColorSchema
+                            Case ColorSchemaEnum.Office2007Blue
+                                m_SuperTooltip.ForeColor = Color.MidnightBlue
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
+                            Case ColorSchemaEnum.Office2010Blue
+                                m_SuperTooltip.ForeColor = Color.MidnightBlue
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
+                            Case ColorSchemaEnum.Office2007Silver
+                                m_SuperTooltip.ForeColor = Color.Black
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                            Case ColorSchemaEnum.Office2010Silver
+                                m_SuperTooltip.ForeColor = Color.Black
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                            Case ColorSchemaEnum.Office2007Black
+                                m_SuperTooltip.ForeColor = Color.DimGray
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                            Case ColorSchemaEnum.Office2010Black
+                                m_SuperTooltip.ForeColor = Color.DimGray
+                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                        End Select
+
+                    End If
+
+                    Dim frmParentCollection As FormCollection = Application.OpenForms
+
+                    If frmParentCollection IsNot Nothing AndAlso frmParentCollection.Count > 0 Then
+                        For Each frmDisplay As Object In frmParentCollection
+                            ' Skipping this form avoids re-entering this setter. With Custom, the
+                            ' equality guard would not stop that re-entry.
+                            If frmDisplay Is Me Then Continue For
+
+                            ' Only open forms that implement IColorSchema are updated. Others keep
+                            ' their current look.
+                            Dim MyInterface As Type = frmDisplay.GetType.GetInterface(GetType(Cydalio.Common.IColorSchema).FullName)
+
+                            If MyInterface IsNot Nothing AndAlso MyInterface.IsInterface Then
+                                CType(frmDisplay, Cydalio.Common.IColorSchema).ColorSchema = MyValue
+                            End If
+                        Next
+                    End If
+
+                Catch ex As Exception
+                End Try
+
+            End If
+
+        End Set
+    End Property
+
+#End Region
+#End Region
+
+End Class

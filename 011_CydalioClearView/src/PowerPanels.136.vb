@@ -1,0 +1,204 @@
+Imports System.IO
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.Controls
+Imports C1.Win.C1Command
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Common
+Imports Cydalio.OlapParser
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+#Region "Handlers - Ribbon"
+
+#Region "Copy Panel - Ribbon"
+    Friend Sub OnRBPastePanel(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim p As SmartPanel
+        Dim objCopyPanelData As PPCopyPanel
+        Dim objReportSheet As CVReportSheet
+        Dim objActiveTab As C1DockingTabPage
+        Dim objType As Type
+        Dim Oldpage As IBaseDocument
+
+        If Me.CopyPanelClipboard.Data Is Nothing Then Return
+        ' The check is on the exact runtime type, so an object of a class derived from PPCopyPanel
+        ' is treated as nothing to paste.
+        If Me.CopyPanelClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then Return
+
+        objCopyPanelData = Nothing
+        objCopyPanelData = CType(Me.CopyPanelClipboard.Data, PPCopyPanel)
+        If objCopyPanelData Is Nothing Then Return
+        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
+
+        p = Nothing
+        If Me.DockingTabs.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabs.TabPages
+                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
+                If objType IsNot Nothing AndAlso objType.IsInterface Then
+                    Oldpage = CType(objActiveTab, IBaseDocument)
+                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                        ' The first open tab whose panel with this ID casts to a SmartPanel wins.
+                        ' If the result is Nothing, the search goes on to the next tab.
+                        p = CType(Oldpage.GetPanelByID(objCopyPanelData.PanelID), SmartPanel)
+                        If p IsNot Nothing Then Exit For
+                    End If
+                End If
+            Next
+        End If
+
+        If p Is Nothing Then Return
+        ' A found panel with no child controls is not pasted.
+        If p.Controls.Count <= 0 Then Return
+
+        objReportSheet = Me.ActiveReportSheet
+        If objReportSheet Is Nothing Then Return
+
+        objReportSheet.PastePanel(p)
+
+    End Sub
+    ''' <summary>
+    ''' Reports whether copied panel members can be pasted into the selected panel.
+    ''' </summary>
+    Friend Function IsCopyPanelMembersPresent() As Boolean Implements IPowerPanel.IsCopyPanelMembersPresent
+        Dim p As SmartPanel
+        Dim objCopyPanelData As PPCopyPanel
+        Dim objActiveTab As C1DockingTabPage
+        Dim objType As Type
+        Dim Oldpage As IBaseDocument
+
+        If Me.CopyPanelMembersClipboard.Data Is Nothing Then
+            Return False
+        End If
+        If Me.CopyPanelMembersClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then
+            Return False
+        End If
+
+        objCopyPanelData = Nothing
+        objCopyPanelData = CType(Me.CopyPanelMembersClipboard.Data, PPCopyPanel)
+        If objCopyPanelData Is Nothing Then
+            Return False
+        End If
+        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then
+            Return False
+        End If
+
+        If objCopyPanelData.Tag Is Nothing Then Return False
+        ' Copied members also need a ParserBuilder Tag of that exact type. A plain panel copy has
+        ' no such requirement.
+        If objCopyPanelData.Tag.GetType() IsNot GetType(ParserBuilder) Then Return False
+
+        p = Me.SelectedPanel
+        If p Is Nothing Then
+            Return False
+        End If
+
+        ' When the selected panel's Tag is this same copy data, the selected panel is the copied
+        ' panel itself, and pasting is refused.
+        If Object.Equals(p.Tag, objCopyPanelData) Then
+            Return False
+        End If
+
+        If Me.DockingTabs.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabs.TabPages
+                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
+                If objType IsNot Nothing AndAlso objType.IsInterface Then
+                    Oldpage = CType(objActiveTab, IBaseDocument)
+                    ' True only while the copied panel still exists in an open tab. Once its
+                    ' source tab is closed, the members can no longer be pasted.
+                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                        Return True
+                    End If
+                End If
+            Next
+        End If
+
+        Return False
+
+    End Function
+
+    ''' <summary>
+    ''' Reports whether a copied panel can be pasted into the selected panel.
+    ''' </summary>
+    Friend Function IsCopyPanelPresent() As Boolean Implements IPowerPanel.IsCopyPanelPresent
+        Dim p As SmartPanel
+        Dim objCopyPanelData As PPCopyPanel
+        Dim objActiveTab As C1DockingTabPage
+        Dim objType As Type
+        Dim Oldpage As IBaseDocument
+
+        If Me.CopyPanelClipboard.Data Is Nothing Then
+            Return False
+        End If
+        If Me.CopyPanelClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then
+            Return False
+        End If
+
+        objCopyPanelData = Nothing
+        objCopyPanelData = CType(Me.CopyPanelClipboard.Data, PPCopyPanel)
+        If objCopyPanelData Is Nothing Then
+            Return False
+        End If
+        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then
+            Return False
+        End If
+
+        p = Me.SelectedPanel
+        If p Is Nothing Then
+            Return False
+        End If
+
+        If Object.Equals(p.Tag, objCopyPanelData) Then
+            Return False
+        End If
+
+        If Me.DockingTabs.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabs.TabPages
+                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
+                If objType IsNot Nothing AndAlso objType.IsInterface Then
+                    Oldpage = CType(objActiveTab, IBaseDocument)
+                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                        Return True
+                    End If
+                End If
+            Next
+        End If
+
+        Return False
+
+    End Function
+
+
+#End Region
+
+    Private Sub OnRBSnapShotNewWindow(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim objPage As IBaseDocument
+        objPage = Me.SelectedItem
+        If objPage Is Nothing Then Return
+
+        ' The page is marked saved before the close below, so the close sees it as not dirty.
+        objPage.IsDirty = False
+        'Sequence Needed: Close then Save.. Because once file is closed snapshot will disappear and will
+        'not be added to the latest tree items
+        ClosePageToLatestNode(objPage)
+        SaveHistory(True, objPage, True)
+    End Sub
+
+#Region "Edit Ribbon"
+    Private Sub OnRSBConnectToCube(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim objPivot As PivotTable = Me.SelectedPivotTable
+        If objPivot Is Nothing Then Return
+
+        ' Reconnect is called on the pivot only when drill is enabled. The Reconnect event is
+        ' raised in every case.
+        If objPivot.IsDrillEnabled Then
+            objPivot.Reconnect()
+        End If
+        objPivot.PerformEvent(PivotTableOperations.Reconnect, Nothing)
+
+    End Sub
+
+#End Region
+
+#End Region
+
+
+End Class

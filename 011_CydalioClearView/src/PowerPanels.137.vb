@@ -1,0 +1,225 @@
+#Region "Imports"
+
+Imports C1.Win.C1Ribbon
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP
+
+#End Region
+
+Partial Public Class PowerPanels
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IRankTrendTableEvents
+    Implements IPowerPanel
+    Implements ISegmentationControlEvents
+    Implements ISQLTableEvents
+
+#Region " PowerPanel ContextMenu Events"
+
+    Private Sub OnRBStartPage(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        If dckStartPage Is Nothing Then
+            Return
+        End If
+
+        ' The start page may have been removed from pnlMain. If it is not among its tab pages, it
+        ' is added back before being selected.
+        If pnlMain.TabPages.Count > 0 Then
+            If pnlMain.TabPages.Contains(dckStartPage) Then
+                pnlMain.SelectedTab = dckStartPage
+            Else
+                pnlMain.Controls.Add(dckStartPage)
+                pnlMain.SelectedTab = dckStartPage
+            End If
+        Else
+            pnlMain.Controls.Add(dckStartPage)
+            pnlMain.SelectedTab = dckStartPage
+        End If
+
+    End Sub
+
+    Private Sub OnRBStartPageAddReportGroup(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        If dckStartPage Is Nothing Then
+            Return
+        End If
+
+        ' This makes sure the start page is present and selected before a report group is added.
+        ' OnRBStartPage ignores its sender, so Nothing is passed.
+        OnRBStartPage(Nothing, EventArgs.Empty)
+
+        CType(dckStartPage, DockStartPage).AddReportGroup(True)
+
+    End Sub
+
+    Private Sub OnRBStartPageNodeSize(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        If dckStartPage Is Nothing Then
+            Return
+        End If
+
+        OnRBStartPage(Nothing, EventArgs.Empty)
+
+        ' The sender is matched by reference to the ribbon buttons. Any other sender leaves the
+        ' node size unchanged, but the page is still refreshed.
+        Select Case True
+            Case MySender Is RBNodeSizeSmall
+                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Small
+            Case MySender Is RBNodeSizeMedium
+                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Medium
+            Case MySender Is RBNodeSizeLarge
+                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Large
+        End Select
+
+        dckStartPage.Refresh()
+
+    End Sub
+
+    Private Sub RGStartPage_DialogLauncherClick(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        If dckStartPage Is Nothing Then
+            Return
+        End If
+
+        OnRBStartPage(Nothing, EventArgs.Empty)
+
+    End Sub
+
+#End Region
+
+    Private Sub OnRibbonTabSelected(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        If mvarIsStartup Then
+            Return
+        End If
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        Select Case True
+            Case MySender Is RTHome
+
+            Case MySender Is RTStartPage
+                ' Menus are built only when the start page tab is the one now selected.
+                If RTStartPage.Selected Then
+                    InitialiseStartPageMenus()
+                End If
+
+            Case MySender Is RTPivotTable
+
+            Case MySender Is RTPivotGraph
+
+            Case MySender Is RTDAXTable
+
+            Case MySender Is RTRankTrend
+
+            Case MySender Is RTSQLTable
+
+            Case MySender Is RTConditional
+                ' Menus are built only while the explorer panel is visible and the explorer is
+                ' still empty. That makes it a one-time build. If the panel is hidden, the build
+                ' waits until the tab is selected again with the panel shown.
+                If pnlExplorers.Visible AndAlso ConditionalExplorer.Items.Count = 0 Then
+                    SetCursor(Cursors.WaitCursor)
+                    SetPanelProgress("Initialising Conditional menus...", True)
+                    InitialiseConditionalMenus()
+                    SetPanelProgress(String.Empty, False)
+                    SetCursor(Cursors.Default)
+                End If
+
+            Case MySender Is RTDistribution
+                ' Same one-time rule as the Conditional tab, checked against the node count.
+                If pnlExplorers.Visible AndAlso DistributionExplorer.Nodes.Count = 0 Then
+                    SetCursor(Cursors.WaitCursor)
+                    SetPanelProgress("Initialising Distribution menus...", True)
+                    InitialiseDistributionMenus(False)
+                    SetPanelProgress(String.Empty, False)
+                    SetCursor(Cursors.Default)
+                End If
+
+            Case MySender Is RTSegmentation
+                ' Same one-time rule as the Conditional tab, checked against the node count.
+                If pnlExplorers.Visible AndAlso SegmentationExplorer.Nodes.Count = 0 Then
+                    SetCursor(Cursors.WaitCursor)
+                    SetPanelProgress("Initialising Segementation menus...", True)
+                    InitialiseSegmentationMenus()
+                    SetPanelProgress(String.Empty, False)
+                    SetCursor(Cursors.Default)
+                End If
+        End Select
+
+    End Sub
+
+#Region " Refresh Events"
+
+    Private Sub OnRibbonVisualStyleChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        ' Office 2010 styles get white panels. Every other style uses the system control colour.
+        Select Case Ribbon.VisualStyle
+            Case VisualStyle.Office2010Blue, VisualStyle.Office2010Black, VisualStyle.Office2010Silver
+                pnlExplorers.BackColor = Color.White
+                pnlCubeObjects.BackColor = Color.White
+                pnlFilter.BackColor = Color.White
+                pnlConditional.BackColor = Color.White
+                pnlSegmentation.BackColor = Color.White
+                pnlDistribution.BackColor = Color.White
+
+            Case Else
+                pnlExplorers.BackColor = SystemColors.Control
+                pnlCubeObjects.BackColor = SystemColors.Control
+                pnlFilter.BackColor = SystemColors.Control
+                pnlConditional.BackColor = SystemColors.Control
+                pnlSegmentation.BackColor = SystemColors.Control
+                pnlDistribution.BackColor = SystemColors.Control
+
+        End Select
+
+    End Sub
+
+#End Region
+
+    Private Sub InitialiseStartPage()
+
+        ' Each call creates a new start page and adds it to pnlMain.
+        dckStartPage = New DockStartPage(Me)
+        dckStartPage.Text = My.Resources.StartPageCaption
+        pnlMain.Controls.Add(dckStartPage)
+        dckStartPage.Show()
+
+    End Sub
+
+    ''' <summary>
+    ''' Will close all docking panel that have been opened
+    ''' </summary>
+    ''' <remarks></remarks>
+    Friend Sub HideAllDockingContents()
+
+        dckSearch.Hide()
+        ' Only the report server panel is closed. The others are hidden, either with Hide or by
+        ' setting Visible to False.
+        dckReportServer.Close()
+
+        dckCubeObjects.Visible = False
+        dckFilter.Visible = False
+        dckConditional.Visible = False
+        dckSegmentation.Visible = False
+        dckDistribution.Visible = False
+        dckSolution.Visible = False
+        dckProperties.Visible = False
+        dckKPIs.Visible = False
+
+    End Sub
+
+End Class

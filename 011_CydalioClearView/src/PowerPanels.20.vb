@@ -1,0 +1,208 @@
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.SQL
+Imports Cydalio.Win.Connection
+Imports Cydalio.Common
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP.Data
+Imports Cydalio.Olap.Server
+Imports Cydalio.DBServer
+Imports Cydalio.Solutions
+Imports System.Data.SqlClient
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Common.Date
+Imports Cydalio.Common.Math
+Imports Cydalio.Common.Math.Statistics
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Ribbon
+Imports System.Drawing
+
+Partial Public Class PowerPanels
+    Inherits C1RibbonForm
+
+#Region " C2 - Distribution Analysis "
+
+    ''' <summary>
+    ''' Handler shared by all fourteen parameter toggles. It makes them act as one radio group:
+    ''' after it runs, exactly one toggle is pressed, and the one matching the sender stays pressed
+    ''' even when it was clicked while already on.
+    ''' </summary>
+    Private Sub OnDistrbutionParametersChanged(MySender As Object, e As EventArgs)
+        Dim myBalanceValueType As BalanceValueTypeEnum
+        Dim myChanged As Boolean
+        Dim myDistributionAnalysis As IDistributionAnalysis
+
+        ' A sender that is not one of the toggles falls through the Select with the default Mean
+        ' and myChanged False. That leaves Mean pressed and the analysis untouched.
+        If MySender Is Nothing Then Return
+
+        myChanged = False
+        myBalanceValueType = BalanceValueTypeEnum.Mean
+
+        ' All toggles are cleared first so that the assignments below decide the final state
+        ' alone.
+        RBParameters_Mean.Pressed = False
+        RBParameters_Median.Pressed = False
+        RBParameters_0315_Average.Pressed = False
+        RBParameters_1685_Average.Pressed = False
+        RBParameters_005_Average.Pressed = False
+        RBParameters_195Average.Pressed = False
+        RBParameters_Average_STdDev.Pressed = False
+        RBParameters_Average_And_StdDev.Pressed = False
+        RBParameters_Average_3_StdDev.Pressed = False
+        RBParameters_Average_And_3_StdDev.Pressed = False
+        RBParameters_20_Maximum.Pressed = False
+        RBParameters_40_Maximum.Pressed = False
+        RBParameters_60_Maximum.Pressed = False
+        RBParameters_80_Maximum.Pressed = False
+
+        Select Case True
+            Case MySender Is RBParameters_Mean
+                myBalanceValueType = BalanceValueTypeEnum.Mean
+                myChanged = True
+            Case MySender Is RBParameters_Median
+                myBalanceValueType = BalanceValueTypeEnum.Median
+                myChanged = True
+            Case MySender Is RBParameters_0315_Average
+                myBalanceValueType = BalanceValueTypeEnum.Average0315
+                myChanged = True
+            Case MySender Is RBParameters_1685_Average
+                myBalanceValueType = BalanceValueTypeEnum.Average1685
+                myChanged = True
+            Case MySender Is RBParameters_005_Average
+                myBalanceValueType = BalanceValueTypeEnum.Average005
+                myChanged = True
+            Case MySender Is RBParameters_195Average
+                myBalanceValueType = BalanceValueTypeEnum.Average195
+                myChanged = True
+            Case MySender Is RBParameters_Average_STdDev
+                myBalanceValueType = BalanceValueTypeEnum.AverageStdDev
+                myChanged = True
+            Case MySender Is RBParameters_Average_And_StdDev
+                myBalanceValueType = BalanceValueTypeEnum.AverageAndStdDev
+                myChanged = True
+            Case MySender Is RBParameters_Average_3_StdDev
+                myBalanceValueType = BalanceValueTypeEnum.Average3StdDev
+                myChanged = True
+            Case MySender Is RBParameters_Average_And_3_StdDev
+                myBalanceValueType = BalanceValueTypeEnum.AverageAnd3StdDev
+                myChanged = True
+            Case MySender Is RBParameters_20_Maximum
+                myBalanceValueType = BalanceValueTypeEnum.Maximum20
+                myChanged = True
+            Case MySender Is RBParameters_40_Maximum
+                myBalanceValueType = BalanceValueTypeEnum.Maximum40
+                myChanged = True
+            Case MySender Is RBParameters_60_Maximum
+                myBalanceValueType = BalanceValueTypeEnum.Maximum60
+                myChanged = True
+            Case MySender Is RBParameters_80_Maximum
+                myBalanceValueType = BalanceValueTypeEnum.Maximum80
+                myChanged = True
+        End Select
+
+        ' Each comparison is true for at most one toggle, since each button maps to a distinct
+        ' enum value.
+        RBParameters_Mean.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Mean)
+        RBParameters_Median.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Median)
+        RBParameters_0315_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average0315)
+        RBParameters_1685_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average1685)
+        RBParameters_005_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average005)
+        RBParameters_195Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average195)
+        RBParameters_Average_STdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageStdDev)
+        RBParameters_Average_And_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageAndStdDev)
+        RBParameters_Average_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average3StdDev)
+        RBParameters_Average_And_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageAnd3StdDev)
+        RBParameters_20_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum20)
+        RBParameters_40_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum40)
+        RBParameters_60_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum60)
+        RBParameters_80_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum80)
+
+        ' ApplyDistributionAnalysisParameters is called only when the chosen type differs from the
+        ' open analysis. Re-clicking the active toggle therefore triggers no refresh.
+        If myChanged Then
+            myDistributionAnalysis = CType(GetCurrentDistributionAnalysis(), IDistributionAnalysis)
+            If myDistributionAnalysis Is Nothing Then Return
+            If myDistributionAnalysis.BalanceValueType <> myBalanceValueType Then
+                ' Parameters are applied before the refresh, so the refresh draws with the new
+                ' settings.
+                ApplyDistributionAnalysisParameters()
+                RefreshDistributionAnalysis()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Applies the picker color to the open analysis only when it differs from the stored
+    ''' ReferenceColor.
+    ''' </summary>
+    Private Sub OnReferenceColorChanged(MySender As Object, e As EventArgs)
+        Dim myDistributionAnalysis As IDistributionAnalysis
+        Dim myColor As Color
+
+        ' Changes raised while mvarFirstPass is set are ignored.
+        If mvarFirstPass Then Return
+        If MySender Is Nothing Then Return
+
+        myDistributionAnalysis = CType(GetCurrentDistributionAnalysis(), IDistributionAnalysis)
+        If myDistributionAnalysis Is Nothing Then Return
+
+        myColor = myDistributionAnalysis.ReferenceColor
+        ' Color.Equals also compares the name. A named color and an unnamed color with the same
+        ' ARGB value count as different here, so they still cause an apply and refresh.
+        If Not myColor.Equals(RCPReferenceColor.Color) Then
+            ApplyDistributionAnalysisParameters()
+            RefreshDistributionAnalysis()
+        End If
+    End Sub
+#End Region
+
+#Region " C2 - Chart 2D "
+    ''' <summary>
+    ''' Required by IPivotGraphEvents. No event is acted on here.
+    ''' </summary>
+    Public Sub OnPivotGraphEvents(ByRef MySender As PivotGraph, MyProperty As PivotGraphEvents, ByRef MyData As Object) Implements IPivotGraphEvents.OnPivotGraphEvents
+    End Sub
+
+    ''' <summary>
+    ''' Builds all fifteen Chart 2D menu groups in order. They are filled from the graph only when
+    ''' MyPivotGraph is not Nothing.
+    ''' </summary>
+    Private Sub InitialiseGraph2DMenus(ByRef MyPivotGraph As PivotGraph)
+        Me.Cursor = Cursors.WaitCursor
+        SetPanelProgress("Preparing Chart 2D menus...", True)
+        Try
+            ' An exception in any step skips the remaining steps without being reported.
+            InitialiseGraph2DMenuGroup1()
+            InitialiseGraph2DMenuGroup2()
+            InitialiseGraph2DMenuGroup3()
+            InitialiseGraph2DMenuGroup4()
+            InitialiseGraph2DMenuGroup5()
+            InitialiseGraph2DMenuGroup6()
+            InitialiseGraph2DMenuGroup7()
+            InitialiseGraph2DMenuGroup8()
+            InitialiseGraph2DMenuGroup9()
+            InitialiseGraph2DMenuGroup10()
+            InitialiseGraph2DMenuGroup11()
+            InitialiseGraph2DMenuGroup12()
+            InitialiseGraph2DMenuGroup13()
+            InitialiseGraph2DMenuGroup14()
+            InitialiseGraph2DMenuGroup15()
+
+            ' The groups above are built even without a graph. Only UpdateGraph2DMenus needs one.
+            If MyPivotGraph Is Nothing Then Return
+
+            SetPanelProgress("Initialising Chart 2D menus...", True)
+            UpdateGraph2DMenus()
+        Catch ex As Exception
+        End Try
+        SetPanelProgress(String.Empty, False)
+        Me.Cursor = Cursors.Default
+    End Sub
+#End Region
+
+#Region " PowerPanels internal variables / properties "
+#End Region
+
+End Class

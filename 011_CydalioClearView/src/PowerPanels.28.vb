@@ -1,0 +1,185 @@
+Imports C1.C1Preview
+Imports C1.C1Report
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+
+Imports C1.C1Excel
+Imports C1.Win.C1Chart3D
+
+Imports System
+Imports System.Math
+Imports System.ComponentModel.Design
+
+
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.Common
+Imports Cydalio.BIAnalysis.Segmentation
+
+Imports Cydalio.BIAnalysis.Data
+
+Imports System.Drawing
+Imports System.Windows.Forms
+
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.LookUp
+Imports Cydalio.Win.Controls.LookUp.LookUpEdit
+
+Imports Cydalio.Common
+Imports Cydalio.Common.Reports
+
+Imports Cydalio.DBServer
+Imports Cydalio.DBServer.Globals
+Imports Cydalio.DBServer.Entity
+Imports Cydalio.Win.Controls.CSharp
+Imports Cydalio.Win.SQL
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+#Region "| PivotGraph Axis X |"
+
+    Private Sub OnAxisXPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim GridBar As PivotGraph = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+
+        ' CType returns Nothing only when ActiveWindow is Nothing. An active window of any
+        ' other type raises InvalidCastException instead.
+        GridBar = CType(ActiveWindow, PivotGraph)
+        If GridBar Is Nothing Then Exit Sub
+        If Not GridBar.HasAxisX Then Exit Sub
+
+        ' All three checks are cleared first, so a sender that matches no case still leaves
+        ' the menu rebuilt from the chart below.
+        Me.cbMnuXAxisReversed.Checked = False
+        Me.cbMnuXAxisNormal.Checked = False
+        Me.cbMnuXAxisHidden.Checked = False
+
+        ' Select Case True runs only the first case whose reference comparison holds, so each
+        ' command changes the axis at most once.
+        Select Case True
+            Case MySender Is Me.cbMnuXAxisReversed
+                ' Choosing a direction also shows the axis, so the same command brings back an
+                ' axis that was hidden.
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = True
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Reversed = True
+            Case MySender Is Me.cbMnuXAxisNormal
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = True
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Reversed = False
+            Case MySender Is Me.cbMnuXAxisHidden
+                ' Hiding leaves Reversed as it is. Both direction commands set it explicitly
+                ' when the axis is shown again.
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = False
+        End Select
+
+        ' The checks come from the chart's state, not from the sender, so exactly one of the
+        ' three is checked. For example, Visible=True and Reversed=False checks only Normal.
+        Me.cbMnuXAxisReversed.Checked = GridBar.ChartArea.AxisX.Visible AndAlso GridBar.ChartArea.AxisX.Reversed
+        Me.cbMnuXAxisNormal.Checked = GridBar.ChartArea.AxisX.Visible AndAlso Not GridBar.ChartArea.AxisX.Reversed
+        Me.cbMnuXAxisHidden.Checked = Not GridBar.ChartArea.AxisX.Visible
+    End Sub
+
+    Private Sub OnAxisXLabels(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim GridBar As PivotGraph = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+
+        GridBar = CType(ActiveWindow, PivotGraph)
+        If GridBar Is Nothing Then Exit Sub
+        If Not GridBar.HasAxisX Then Exit Sub
+
+        Select Case True
+            Case MySender Is Me.miXAxisLabelsNone
+                ' Hiding the labels also removes the tick marks. Compass is left unchanged, so
+                ' the axis keeps its last side.
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.miXAxisLabelsNone.Checked = True
+            Case MySender Is Me.miXAxisLabelsTop
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                ' North places the labels and major ticks above the plot area, and South
+                ' places them below. Minor ticks are always off.
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.North
+                Me.miXAxisLabelsTop.Checked = True
+            Case MySender Is Me.miXAxisLabelsBottom
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.South
+                Me.miXAxisLabelsBottom.Checked = True
+        End Select
+    End Sub
+
+    Private Sub OnAxisXTitle(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim GridBar As PivotGraph = Nothing
+        Dim PGraph As Cydalio.Olap.Data.PivotGraphData = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+
+        GridBar = CType(ActiveWindow, PivotGraph)
+        If GridBar Is Nothing Then Exit Sub
+        If Not GridBar.HasAxisX Then Exit Sub
+
+        Me.miXAxisTitleNone.Checked = False
+        Me.miShowXAxisTitle.Checked = False
+
+        Select Case True
+            Case MySender Is Me.miXAxisTitleNone
+                ' An empty Text is what counts as "no title" in the checks below.
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text = String.Empty
+            Case MySender Is Me.miShowXAxisTitle
+                ' The title comes from the PivotGraphData held in the window's Tag. When the
+                ' Tag is Nothing, the current text is kept.
+                PGraph = CType(ActiveWindow.Tag, Cydalio.Olap.Data.PivotGraphData)
+                If Not PGraph Is Nothing Then
+                    CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text = PGraph.AxisXTitle
+                End If
+        End Select
+
+        ' If the stored AxisXTitle is empty, choosing Show still leaves "None" checked.
+        Me.miXAxisTitleNone.Checked = String.Equals(CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text, String.Empty)
+        Me.miShowXAxisTitle.Checked = Not String.Equals(CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text, String.Empty)
+    End Sub
+
+#End Region
+
+#Region "| PivotGraph Axis Y |"
+    Private Sub OnAxisYPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim GridBar As PivotGraph = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+
+        GridBar = CType(ActiveWindow, PivotGraph)
+        If GridBar Is Nothing Then Exit Sub
+        If Not GridBar.HasAxisY Then Exit Sub
+
+        Me.cbMnuYAxisReversed.Checked = False
+        Me.cbMnuYAxisNormal.Checked = False
+        Me.cbMnuYAxisHidden.Checked = False
+
+        Select Case True
+            Case MySender Is Me.cbMnuYAxisReversed
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = True
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed = True
+            Case MySender Is Me.cbMnuYAxisNormal
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = True
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed = False
+            Case MySender Is Me.cbMnuYAxisHidden
+                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = False
+        End Select
+
+        ' The checks are derived from the chart the same way as for the X axis, so exactly one
+        ' item stays checked.
+        Me.cbMnuYAxisReversed.Checked = CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible AndAlso CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed
+        Me.cbMnuYAxisNormal.Checked = CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible AndAlso Not CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed
+        Me.cbMnuYAxisHidden.Checked = Not CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible
+    End Sub
+#End Region
+
+End Class

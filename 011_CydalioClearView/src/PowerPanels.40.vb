@@ -1,0 +1,180 @@
+Imports Cydalio.Common.Data
+Imports Cydalio.Common.Data.SQL
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IDAXTableEvents, Cydalio.Win.OLAP.IRankTrendTableEvents, IPowerPanel, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.ISQLTableEvents
+
+#Region " Pivot Graph Events "
+
+#Region " Header / Footer "
+
+    ''' <summary>
+    ''' One handler serves every header and footer ribbon button, and the sender tells them
+    ''' apart. The Visible buttons toggle the current state, and the compass buttons set one
+    ''' fixed side.
+    ''' </summary>
+    Private Sub OnPivotGraph2DHeaderFooter(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim graph As Cydalio.Win.OLAP.PivotGraph
+
+        If MySender Is Nothing Then Exit Sub
+
+        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+
+        If graph Is Nothing Then Exit Sub
+
+        ' Select Case True runs the first Case whose reference test holds. A sender that
+        ' matches none leaves the chart unchanged but still reaches InitialiseRibbon.
+        Select Case True
+
+            Case MySender Is RBHeaderVisible
+                graph.Header.Visible = Not graph.Header.Visible
+
+            Case MySender Is RBHeaderNorth
+                graph.Header.Compass = C1.Win.C1Chart.CompassEnum.North
+
+            Case MySender Is RBHeaderSouth
+                graph.Header.Compass = C1.Win.C1Chart.CompassEnum.South
+
+            Case MySender Is RBHeaderEast
+                graph.Header.Compass = C1.Win.C1Chart.CompassEnum.East
+
+            Case MySender Is RBHeaderWest
+                graph.Header.Compass = C1.Win.C1Chart.CompassEnum.West
+
+            Case MySender Is RMHeaderPosition
+
+            Case MySender Is RBFooterVisible
+                graph.Footer.Visible = Not graph.Footer.Visible
+
+            Case MySender Is RBFooterNorth
+                graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.North
+
+            Case MySender Is RBFooterSouth
+                graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.South
+
+            Case MySender Is RBFooterEast
+                graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.East
+
+            Case MySender Is RBFooterWest
+                graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.West
+
+            Case MySender Is RMFooterPosition
+
+        End Select
+
+        ' Runs after every branch, including the position menus, which change nothing
+        ' themselves.
+        InitialiseRibbon()
+
+    End Sub
+
+#End Region
+
+    Private Sub OnRTBHeaderFooterTextChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim graph As Cydalio.Win.OLAP.PivotGraph
+
+        ' Checked before anything else, so no text is copied to the chart while this flag is
+        ' True.
+        If mvarFiregraph Then Exit Sub
+
+        If MySender Is Nothing Then Exit Sub
+
+        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+
+        If graph Is Nothing Then Exit Sub
+
+        Select Case True
+
+            Case MySender Is RTBHeaderText
+                ' Text typed while the header is hidden is dropped. The header keeps its old
+                ' text when shown again.
+                If Not graph.Header.Visible Then Exit Sub
+                graph.Header.Text = RTBHeaderText.Text
+
+            Case MySender Is RTBFooterText
+                If Not graph.Footer.Visible Then Exit Sub
+                graph.Footer.Text = RTBFooterText.Text
+
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' Opens the styles explorer on the header of the active graph. Does nothing when no
+    ''' control is active, because CType of Nothing gives Nothing.
+    ''' </summary>
+    Private Sub OnRBHeaderStyle(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Dim graph As Cydalio.Win.OLAP.PivotGraph
+
+        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+
+        If graph Is Nothing Then Exit Sub
+
+        ' Both branches end with the styles tab selected. Only a hidden tab is made visible
+        ' first.
+        If Not DTPGraphStyles.TabVisible Then
+
+            DTPGraphStyles.TabVisible = True
+            DTExplorers.SelectedTab = DTPGraphStyles
+
+        Else
+
+            DTExplorers.SelectedTab = DTPGraphStyles
+
+        End If
+
+        ' The enum value decides which element the explorer edits. The footer handler passes
+        ' Footer.
+        CType(DTPGraphStyles, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Header)
+
+    End Sub
+
+    Private Sub OnRBFooterStyle(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        Dim graph As Cydalio.Win.OLAP.PivotGraph
+
+        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+
+        If graph Is Nothing Then Exit Sub
+
+        If Not DTPGraphStyles.TabVisible Then
+
+            DTPGraphStyles.TabVisible = True
+            DTExplorers.SelectedTab = DTPGraphStyles
+
+        Else
+
+            DTExplorers.SelectedTab = DTPGraphStyles
+
+        End If
+
+        CType(DTPGraphStyles, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Footer)
+
+    End Sub
+
+#End Region
+
+#Region " Visual Effects "
+
+#Region "Internal Declarations"
+
+#End Region
+
+#Region " Controls "
+
+    Private WithEvents RNBGraph2DDepth As C1.Win.C1Ribbon.RibbonNumericBox
+    Private WithEvents RNBGraph2DElevation As C1.Win.C1Ribbon.RibbonNumericBox
+    Private WithEvents RNBGraph2DRotation As C1.Win.C1Ribbon.RibbonNumericBox
+    Private WithEvents RNBGraph2DAlpha As C1.Win.C1Ribbon.RibbonNumericBox
+    Private WithEvents RCBVisualEffectsEnable As C1.Win.C1Ribbon.RibbonCheckBox
+    Private WithEvents RNBVisualEffectsBrightness As C1.Win.C1Ribbon.RibbonNumericBox
+
+#End Region
+
+#End Region
+
+End Class

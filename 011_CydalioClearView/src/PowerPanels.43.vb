@@ -1,0 +1,149 @@
+Imports Cydalio.Win.OLAP
+Imports C1.Win.C1Chart
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    ''this variable controls the loading of the graph and prevents it from unnecessarily loading 
+    ''any time a graph property is changed -otherwise the ui would update frequently 
+    ''and the user experience would be poor
+
+#Region " Tools Settings Events"
+    Private Sub OnRNBFillStyle(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oGraph As PivotGraph
+
+        If mvarFirstPass = True Then Exit Sub
+        If mvarFiregraph Then Exit Sub
+        If MySender Is Nothing Then Exit Sub
+
+        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        If oGraph Is Nothing Then Exit Sub
+
+        ' Setting the flag makes any handler that checks mvarFiregraph exit while opacity is
+        ' applied. The Catch swallows every exception, so the reset below always runs.
+        mvarFiregraph = True
+
+        Try
+            If oGraph.ChartGroups.Group0.ChartData.SeriesList.Count > 0 Then
+                For Each oSeries As ChartDataSeries In oGraph.ChartGroups.Group0.ChartData.SeriesList
+                    ' Every series gets the same opacity as the 3-D chart area.
+                    oSeries.FillStyle.Opacity = CDbl(rnbFillStyle.Value)
+                Next
+            End If
+
+            If Not oGraph.Chart3D Is Nothing Then oGraph.Chart3D.ChartArea.Style.Opacity = CDbl(rnbFillStyle.Value)
+        Catch ex As Exception
+        End Try
+
+        mvarFiregraph = False
+    End Sub
+
+    ''' <summary>
+    ''' Applies a rotation slider to the graph settings and the 3-D chart. Unlike the fill and
+    ''' effect handlers, it does not check mvarFiregraph.
+    ''' </summary>
+    Private Sub OnGraph3DEffects(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oGraph As PivotGraph
+
+        If mvarFirstPass = True Then Exit Sub
+        If MySender Is Nothing Then Exit Sub
+
+        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        If oGraph Is Nothing Then Exit Sub
+
+        ' Pie charts ignore all rotation input; the stored settings are left unchanged too.
+        If oGraph.ChartGroups.Group0.ChartType = Chart2DTypeEnum.Pie Then Exit Sub
+
+        ' Select Case True runs the first case whose sender matches by reference. Any other sender
+        ' changes no setting but still reapplies the stored rotation below.
+        Select Case True
+            Case MySender Is Me.rnbRotationX
+                Me.CurrentGraphControl.Settings.Chart3D.View.RotationX = CInt(rnbRotationX.Value)
+            Case MySender Is Me.rnbRotationY
+                Me.CurrentGraphControl.Settings.Chart3D.View.RotationY = CInt(rnbRotationY.Value)
+            Case MySender Is Me.rnbRotationZ
+                Me.CurrentGraphControl.Settings.Chart3D.View.RotationZ = CInt(rnbRotationZ.Value)
+        End Select
+
+        ' All three stored angles are copied, so the live 3-D view always matches the settings,
+        ' not just the changed axis.
+        If Not oGraph.Chart3D Is Nothing Then
+            Try
+                oGraph.Chart3D.ChartArea.View.RotationX = oGraph.Settings.Chart3D.View.RotationX
+                oGraph.Chart3D.ChartArea.View.RotationY = oGraph.Settings.Chart3D.View.RotationY
+                oGraph.Chart3D.ChartArea.View.RotationZ = oGraph.Settings.Chart3D.View.RotationZ
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub
+
+    Private Sub OnRCBVisualEffectsEnable(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oGraph As PivotGraph
+
+        If mvarFirstPass = True Then Exit Sub
+        If MySender Is Nothing Then Exit Sub
+
+        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        If oGraph Is Nothing Then Exit Sub
+
+        oGraph.Chart.ChartGroups(0).UseVisualEffects = rcbVisualEffectsEnable.Checked
+        SetVisualEffectsControls()
+    End Sub
+
+    ''' <summary>
+    ''' Routes each shape, lighting, gradient and shadow slider to ChartGroups(0); only that group
+    ''' is changed.
+    ''' </summary>
+    Private Sub OnRNBVisualEffectsBrightnessValueChanged(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oGraph As PivotGraph
+
+        If Me.mvarFirstPass Then Exit Sub
+        If mvarFiregraph Then Exit Sub
+        If MySender Is Nothing Then Exit Sub
+
+        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        If oGraph Is Nothing Then Exit Sub
+
+        ' While visual effects are off, slider changes are dropped rather than stored, so turning
+        ' effects back on does not replay them.
+        If Not oGraph.Chart.ChartGroups(0).UseVisualEffects Then Exit Sub
+
+        Try
+
+            Select Case True
+                Case MySender Is Me.rnbShapeCornerRadius
+                    oGraph.Chart.ChartGroups(0).Shape.CornerRadius = CInt(rnbShapeCornerRadius.Value)
+                Case MySender Is Me.rnbShapeBorderWidth
+                    oGraph.Chart.ChartGroups(0).Shape.BorderWidth = CInt(rnbShapeBorderWidth.Value)
+                Case MySender Is Me.rnbShapeAngle
+                    oGraph.Chart.ChartGroups(0).Shape.Angle = CInt(rnbShapeAngle.Value)
+                Case MySender Is Me.rnbVisualEffectsOpacity
+                    oGraph.Chart.ChartGroups(0).Opacity = CSng(rnbVisualEffectsOpacity.Value)
+                Case MySender Is Me.rnbVisualEffectsBrightness
+                    oGraph.Chart.ChartGroups(0).Lighting.Brightness = CSng(rnbVisualEffectsBrightness.Value)
+                Case MySender Is Me.rnbVisualEffectsContrast
+                    oGraph.Chart.ChartGroups(0).Lighting.Contrast = CSng(rnbVisualEffectsContrast.Value)
+                Case MySender Is Me.rnbGradientIntensity
+                    oGraph.Chart.ChartGroups(0).Gradient.Intensity = CSng(rnbGradientIntensity.Value)
+                Case MySender Is Me.rnbGradientAngle
+                    oGraph.Chart.ChartGroups(0).Gradient.Angle = CInt(rnbGradientAngle.Value)
+                Case MySender Is Me.rnbShadowOffsetX
+                    oGraph.Chart.ChartGroups(0).Shadow.OffsetX = CSng(rnbShadowOffsetX.Value)
+                Case MySender Is Me.rnbShadowOffsetY
+                    oGraph.Chart.ChartGroups(0).Shadow.OffsetY = CSng(rnbShadowOffsetY.Value)
+                Case MySender Is Me.rnbShadowBlur
+                    oGraph.Chart.ChartGroups(0).Shadow.Blur = CSng(rnbShadowBlur.Value)
+                Case MySender Is Me.rnbShadowTransparency
+                    oGraph.Chart.ChartGroups(0).Shadow.Transparency = CSng(rnbShadowTransparency.Value)
+                Case MySender Is Me.rnbShadowDepth
+                    oGraph.Chart.ChartGroups(0).Shadow.Depth = CSng(rnbShadowDepth.Value)
+            End Select
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
+
+
+End Class

@@ -1,0 +1,190 @@
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.Controls
+
+Partial Public Class PowerPanels
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents, IDistributionAnalysisEvents, IDAXTableEvents, IRankTrendTableEvents, IPowerPanel, ISegmentationControlEvents, ISQLTableEvents
+#Region "PivotGraph"
+#Region "PivotGraph Events"
+    ''' <summary>
+    ''' Handles a click on any of the six gradient or shape buttons, applies that setting to the
+    ''' first chart group of the active PivotGraph, then re-syncs the buttons from the chart.
+    ''' </summary>
+    Private Sub OnRTBVisualEffectsGradientShape(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim mvarPivotGraph As PivotGraph
+
+        ' While mvarFirstPass is set, the handler returns before touching the buttons or the
+        ' chart.
+        If mvarFirstPass Then Exit Sub
+
+        If MySender Is Nothing Then Exit Sub
+
+        mvarPivotGraph = CType(ActivatePowerPanel(), PivotGraph)
+        If mvarPivotGraph Is Nothing Then Exit Sub
+
+        ' Only the first chart group is read or changed; if it is hidden, the buttons keep their
+        ' current pressed state.
+        If Not mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).Visible Then Exit Sub
+
+        ' All six are cleared so that only the values read back from the chart below decide which
+        ' buttons end up pressed.
+        RTBVisualEffectsGradient1.Pressed = False
+        RTBVisualEffectsGradient2.Pressed = False
+        RTBVisualEffectsGradient3.Pressed = False
+        RTBVisualEffectsShape1.Pressed = False
+        RTBVisualEffectsShape2.Pressed = False
+        RTBVisualEffectsShape3.Pressed = False
+
+        Select Case True
+            Case MySender Is RTBVisualEffectsGradient1
+                ' Assigning only on change leaves the chart untouched when an already active
+                ' button is clicked again.
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(0, LightGradientEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(0, LightGradientEnum)
+                End If
+            Case MySender Is RTBVisualEffectsGradient2
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(1, LightGradientEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(1, LightGradientEnum)
+                End If
+            Case MySender Is RTBVisualEffectsGradient3
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(2, LightGradientEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(2, LightGradientEnum)
+                End If
+            Case MySender Is RTBVisualEffectsShape1
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(0, LightShapeEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(0, LightShapeEnum)
+                End If
+            Case MySender Is RTBVisualEffectsShape2
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(1, LightShapeEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(1, LightShapeEnum)
+                End If
+            Case MySender Is RTBVisualEffectsShape3
+                If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(2, LightShapeEnum) Then
+                    mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(2, LightShapeEnum)
+                End If
+        End Select
+
+        ' Pressed state comes from the chart, not from the click: clicking Shape2 sets LightShape
+        ' to 1 and presses Shape2, while the gradient button shows the unchanged gradient. A value
+        ' outside 0 to 2 leaves that group with no button pressed.
+        Select Case CInt(mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient)
+            Case 0
+                RTBVisualEffectsGradient1.Pressed = True
+            Case 1
+                RTBVisualEffectsGradient2.Pressed = True
+            Case 2
+                RTBVisualEffectsGradient3.Pressed = True
+        End Select
+
+        Select Case CInt(mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape)
+            Case 0
+                RTBVisualEffectsShape1.Pressed = True
+            Case 1
+                RTBVisualEffectsShape2.Pressed = True
+            Case 2
+                RTBVisualEffectsShape3.Pressed = True
+        End Select
+
+    End Sub
+    ''' <summary>
+    ''' Looks up the SmartPanel whose ID is held in Desktop.ActivePane, searching every docking tab
+    ''' page.
+    ''' </summary>
+    Friend Sub PreparePivotGraphMenus(ByVal MyToolStripMenu As System.Windows.Forms.ToolStripMenuItem)
+        Dim mvarDocumentTypeName As String
+        Dim mvarSmartPanel As SmartPanel
+        Dim mvarDockingTabPage As C1.Win.C1Command.C1DockingTabPage
+        Dim mvarType As Type
+        Dim mvarBaseDocument As IBaseDocument
+
+        If Desktop.ActivePane Is Nothing Then Exit Sub
+
+        mvarDocumentTypeName = String.Empty
+        ' Only a pane of exact type String is looked up; any other type skips the search.
+        If Desktop.ActivePane.[GetType]() Is GetType(String) Then
+            mvarDocumentTypeName = CStr(Desktop.ActivePane)
+            If String.IsNullOrEmpty(mvarDocumentTypeName) Then Exit Sub
+
+            mvarSmartPanel = Nothing
+            If Me.DockingTabs.TabPages.Count > 0 Then
+                For Each mvarDockingTabPage In Me.DockingTabs.TabPages
+                    ' The interface check guards the DirectCast below, so pages not implementing
+                    ' IBaseDocument are skipped instead of throwing.
+                    mvarType = mvarDockingTabPage.[GetType]().GetInterface(GetType(IBaseDocument).FullName)
+
+                    If mvarType IsNot Nothing AndAlso mvarType.IsInterface Then
+                        mvarBaseDocument = DirectCast(mvarDockingTabPage, IBaseDocument)
+
+                        If mvarBaseDocument.IsPanelPresent(mvarDocumentTypeName) Then
+                            mvarSmartPanel = CType(mvarBaseDocument.GetPanelByID(mvarDocumentTypeName), SmartPanel)
+                            ' A page that reports the panel present but returns Nothing does not
+                            ' stop the search.
+                            If mvarSmartPanel IsNot Nothing Then Exit For
+                        End If
+                    End If
+                Next
+            End If
+
+            If mvarSmartPanel Is Nothing Then Exit Sub
+
+            If mvarSmartPanel.Controls.Count <= 0 Then Exit Sub
+        End If
+
+    End Sub
+#End Region
+#End Region
+#Region "Pivot Chart Designer"
+#Region "Pivot Chart Designer Events"
+    ''' <summary>
+    ''' Opens the styles explorer on the tab matching the ribbon group whose dialog launcher was
+    ''' clicked.
+    ''' </summary>
+    Private Sub RGGraphChartArea_DialogLauncherClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim mvarPivotGraph As PivotGraph
+
+        If MySender Is Nothing Then Exit Sub
+
+        mvarPivotGraph = CType(ActivatePowerPanel(), PivotGraph)
+        If mvarPivotGraph Is Nothing Then Exit Sub
+
+        If Not StylesExplorer.Visible Then
+            StylesExplorer.Visible = True
+            DockingExplorers.ShowExplorer(StylesExplorer)
+        Else
+            DockingExplorers.ShowExplorer(StylesExplorer)
+        End If
+
+        ' ChartArea maps to tab 0, PlotArea to 1 and Legend to 2; any other sender keeps the
+        ' current tab.
+        Select Case True
+            Case MySender Is RGGraphChartArea
+                StylesExplorer.TabControl.SelectedIndex = 0
+            Case MySender Is RGGraphPlotArea
+                StylesExplorer.TabControl.SelectedIndex = 1
+            Case MySender Is RGGraphLegend
+                StylesExplorer.TabControl.SelectedIndex = 2
+        End Select
+
+        ' The Chart style is passed whichever tab was selected.
+        CType(StylesExplorer, GraphStylesExplorer).InitialiseStyles(mvarPivotGraph, PivotGraphSelectedStyleEnum.Chart)
+    End Sub
+#End Region
+#End Region
+
+#Region "PivotGraph 3D Events"
+    ''' <summary>
+    ''' PivotGraph3DEvents
+    ''' </summary>
+    Public Sub OnPivotGraph3DEvents(ByRef MySender As PivotGraph, ByVal MyProperty As PivotGraph3DEvents,
+                                    ByRef MyData As Object) Implements IPivotGraph3DEvents.OnPivotGraph3DEvents
+
+    End Sub
+#End Region
+
+End Class

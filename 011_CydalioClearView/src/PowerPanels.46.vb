@@ -1,0 +1,322 @@
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1Chart3D
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents
+    Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+    Implements IPowerPanel
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements Cydalio.Win.OLAP.ISQLTableEvents
+
+    ''' <summary>
+    ''' These three are created by CreateChart3dTypeMenus and are Nothing before it runs.
+    ''' </summary>
+    Private RBGraph3DTypeBar As RibbonToggleButton
+    Private RBGraph3DTypeScatter As RibbonToggleButton
+    Private RBGraph3DTypeSurface As RibbonToggleButton
+    Private RBGraph3DIsContoured As RibbonToggleButton
+    Private RBGraph3DIsZoned As RibbonToggleButton
+    Private RBGraph3DZoneMethodContours As RibbonToggleButton
+    Private RBGraph3DZoneMethodCells As RibbonToggleButton
+    Private RBGraph3DDepthCue As RibbonToggleButton
+    Private RBGraph3DDropLines As RibbonToggleButton
+    Private RBGraph3DIsMeshed As RibbonToggleButton
+    Private RBGraph3DIsShaded As RibbonToggleButton
+    ''' <summary>
+    ''' The colour pickers are not cleared at the top of InitialiseGraph3DMenus. They are always
+    ''' overwritten from the chart's colours.
+    ''' </summary>
+    Private RBGraph3DMeshBottomColor As RibbonColorPicker
+    Private RBGraph3DMeshTopColor As RibbonColorPicker
+    Private RBGraph3DShadedBottomColor As RibbonColorPicker
+    Private RBGraph3DShadedTopColor As RibbonColorPicker
+    Private RBGraph3DSurfaceIsColumnMeshShowing As RibbonToggleButton
+    Private RBGraph3DSurfaceIsRowMeshShowing As RibbonToggleButton
+    ''' <summary>
+    ''' These two are check boxes, so they take Checked rather than Pressed.
+    ''' </summary>
+    Private RCBGraph3DViewBoxed As RibbonCheckBox
+    Private RCBGraph3DViewInteractive As RibbonCheckBox
+    Private RTBSurfaceCeilingShowContours As RibbonToggleButton
+    Private RTBSurfaceCeilingShowZones As RibbonToggleButton
+    Private RTBSurfaceFloorShowContours As RibbonToggleButton
+    Private RTBSurfaceFloorShowZones As RibbonToggleButton
+    ''' <summary>
+    ''' The view buttons are read from Chart3D.View3D, not from Chart3DProperties. They all compare
+    ''' the same value, so at most one is pressed.
+    ''' </summary>
+    Private RBGraph3DViewDefault As RibbonToggleButton
+    Private RBGraph3DViewXY_2D_Neg As RibbonToggleButton
+    Private RBGraph3DViewXY_2D_Pos As RibbonToggleButton
+    Private RBGraph3DViewXZ_2D_Neg As RibbonToggleButton
+    Private RBGraph3DViewXZ_2D_Pos As RibbonToggleButton
+    Private RBGraph3DViewYZ_2D_Neg As RibbonToggleButton
+    Private RBGraph3DViewYZ_2D_Pos As RibbonToggleButton
+    Private RBGraph3DAxisXVisible As RibbonToggleButton
+    Private RBGraph3DAxisYVisible As RibbonToggleButton
+    Private RBGraph3DAxisZVisible As RibbonToggleButton
+
+    ''' <summary>
+    ''' Copies the chart's current settings onto the ribbon controls and does not change the chart.
+    ''' CreateChart3dTypeMenus must already have run, because the three chart type buttons are
+    ''' Nothing until then.
+    ''' </summary>
+    Private Sub InitialiseGraph3DMenus(ByRef MyPivotGraph As PivotGraph3D)
+        SetCursor(Cursors.WaitCursor)
+        SetPanelProgress("Preparing Chart 3D menus...", True)
+#If DEBUGMODE = False Then
+        ' Only builds without DEBUGMODE catch and discard errors, so the progress text and cursor
+        ' are still reset at the end. With DEBUGMODE the exception propagates and the wait cursor
+        ' and progress message stay in place.
+        Try
+#End If
+        ' This replaces the message shown at the start of the method.
+        SetPanelProgress("Initialising Chart 3D menus...", True)
+
+        ' Reset the toggle states
+        RBGraph3DTypeBar.Pressed = False
+        ' Each type button is only ever set to True below. Clearing them first means a change of
+        ' chart type leaves one button pressed, not two.
+        RBGraph3DTypeScatter.Pressed = False
+        RBGraph3DTypeSurface.Pressed = False
+        RBGraph3DIsContoured.Pressed = False
+        RBGraph3DIsZoned.Pressed = False
+        ' Both zone method buttons are compared against the same ZoneMethod value, so at most one
+        ' ends up pressed. Any other ZoneMethod value leaves both unpressed.
+        RBGraph3DZoneMethodContours.Pressed = False
+        RBGraph3DZoneMethodCells.Pressed = False
+        RBGraph3DDepthCue.Pressed = False
+        RBGraph3DDropLines.Pressed = False
+        RBGraph3DIsMeshed.Pressed = False
+        RBGraph3DIsShaded.Pressed = False
+        RBGraph3DSurfaceIsColumnMeshShowing.Pressed = False
+        RBGraph3DSurfaceIsRowMeshShowing.Pressed = False
+
+        ' There is no Case Else, so a chart type other than Scatter, Bar or Surface leaves all
+        ' three type buttons unpressed.
+        Select Case MyPivotGraph.Chart3DProperties.ChartType
+            Case C1.Win.C1Chart3D.Chart3DTypeEnum.Scatter
+
+                ' ** ChartBar
+                ' btnGraph3DTypeScatter
+                '
+                RBGraph3DTypeScatter.Pressed = True
+
+            Case C1.Win.C1Chart3D.Chart3DTypeEnum.Bar
+
+                ' ** ChartBar
+                ' btnGraph3DTypeBar
+                '
+                RBGraph3DTypeBar.Pressed = True
+
+            Case C1.Win.C1Chart3D.Chart3DTypeEnum.Surface
+
+                ' ** ChartBar
+                ' btnGraph3DTypeSurface
+                '
+                RBGraph3DTypeSurface.Pressed = True
+
+        End Select
+
+        ' The following menu items are valid for all chart types.
+
+        ' ** ChartBar
+        ' btnGraph3DIsContoured
+        '
+        RBGraph3DIsContoured.Pressed = (MyPivotGraph.Chart3DProperties.IsContoured)
+
+        ' ** ChartBar
+        ' btnGraph3DIsZoned
+        '
+        RBGraph3DIsZoned.Pressed = (MyPivotGraph.Chart3DProperties.IsZoned)
+
+        ' ** ChartBar
+        ' btnGraph3DZoneMethodContours
+        '
+        RBGraph3DZoneMethodContours.Pressed = (MyPivotGraph.Chart3DProperties.ZoneMethod = ZoneMethodEnum.Contours)
+
+        ' ** ChartBar
+        ' btnGraph3DZoneMethodCells
+        '
+        RBGraph3DZoneMethodCells.Pressed = (MyPivotGraph.Chart3DProperties.ZoneMethod = ZoneMethodEnum.Cells)
+
+        ' ** ChartBar
+        ' btnGraph3DIsDepthCued
+        '
+        RBGraph3DDepthCue.Pressed = (MyPivotGraph.Chart3DProperties.DepthCueing)
+
+        ' ** ChartBar
+        ' btnGraph3DDropLines
+        '
+        RBGraph3DDropLines.Pressed = (MyPivotGraph.Chart3DProperties.DropLines)
+
+        ' ** ChartBar
+        ' btnGraph3DIsMeshed
+        '
+        RBGraph3DIsMeshed.Pressed = (MyPivotGraph.Chart3DProperties.IsMeshed)
+
+        ' ** ChartBar
+        ' btnGraph3DIsShaded
+        '
+        RBGraph3DIsShaded.Pressed = (MyPivotGraph.Chart3DProperties.IsShaded)
+
+        ' ** ChartBar
+        ' btnGraph3DMeshBottomColor
+        '
+        RBGraph3DMeshBottomColor.SelectedColor = MyPivotGraph.Chart3DProperties.MeshBottomColor
+
+        ' ** ChartBar
+        ' btnGraph3DMeshTopColor
+        '
+        RBGraph3DMeshTopColor.SelectedColor = MyPivotGraph.Chart3DProperties.MeshTopColor
+
+        ' ** ChartBar
+        ' btnGraph3DShadedBottomColor
+        '
+        RBGraph3DShadedBottomColor.SelectedColor = MyPivotGraph.Chart3DProperties.ShadedBottomColor
+
+        ' ** ChartBar
+        ' btnGraph3DShadedTopColor
+        '
+        RBGraph3DShadedTopColor.SelectedColor = MyPivotGraph.Chart3DProperties.ShadedTopColor
+
+        ' ** ChartBar
+        ' btnGraph3DSurfaceIsColumnMeshShowing
+        '
+        RBGraph3DSurfaceIsColumnMeshShowing.Pressed = (MyPivotGraph.Chart3DProperties.SurfaceIsColumnMeshShowing)
+
+        ' ** ChartBar
+        ' btnGraph3DSurfaceIsRowMeshShowing
+        '
+        RBGraph3DSurfaceIsRowMeshShowing.Pressed = (MyPivotGraph.Chart3DProperties.SurfaceIsRowMeshShowing)
+
+        ' ** PER CONTOURED TYPE **
+        ' ceiling show contours
+        '
+        RTBSurfaceCeilingShowContours.Pressed = (MyPivotGraph.Chart3DProperties.CeilingShowContours)
+
+        ' ** PER ZONED TYPE **
+        ' ceiling show zones
+        '
+        RTBSurfaceCeilingShowZones.Pressed = (MyPivotGraph.Chart3DProperties.CeilingShowZones)
+
+        ' ** PER CONTOURED TYPE **
+        ' floor show contours
+        '
+        RTBSurfaceFloorShowContours.Pressed = (MyPivotGraph.Chart3DProperties.FloorShowContours)
+
+        ' ** PER ZONED TYPE **
+        ' floor show zones
+        '
+        RTBSurfaceFloorShowZones.Pressed = (MyPivotGraph.Chart3DProperties.FloorShowZones)
+
+        ' ** ViewBar
+        ' btnGraph3DViewDefault
+        '
+        RBGraph3DViewDefault.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.Default)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_XY_Neg
+        '
+        RBGraph3DViewXY_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XYL2D)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_XY_Pos
+        '
+        RBGraph3DViewXY_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XYR2D)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_XZ_Neg
+        '
+        RBGraph3DViewXZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XZL2D)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_XZ_Pos
+        '
+        RBGraph3DViewXZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XZR2D)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_YZ_Neg
+        '
+        RBGraph3DViewYZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.YZL2D)
+
+        ' ** ViewBar
+        ' btnGraph3DView2D_YZ_Pos
+        '
+        RBGraph3DViewYZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.YZR2D)
+
+        ' ** ChartBar
+        ' btnGraph3DView2D_Boxed
+        '
+        RCBGraph3DViewBoxed.Checked = (MyPivotGraph.Chart3DProperties.Boxed)
+
+        ' ** ChartBar
+        ' btnGraph3DView2D_Interactive
+        '
+        RCBGraph3DViewInteractive.Checked = (MyPivotGraph.Chart3DProperties.Interactive)
+
+        ' ** ViewBar
+        ' btnGraph3DShowXAxis
+        '
+        RBGraph3DAxisXVisible.Pressed = (MyPivotGraph.Chart3DProperties.AxisXVisible)
+
+        ' ** ViewBar
+        ' btnGraph3DShowYAxis
+        '
+        RBGraph3DAxisYVisible.Pressed = (MyPivotGraph.Chart3DProperties.AxisYVisible)
+
+        ' ** ViewBar
+        ' btnGraph3DShowZAxis
+        '
+        RBGraph3DAxisZVisible.Pressed = (MyPivotGraph.Chart3DProperties.AxisZVisible)
+
+#If DEBUGMODE = False Then
+        Catch ex As Exception
+        End Try
+#End If
+        ' This runs after a discarded exception in non-DEBUGMODE builds, so the panel leaves the
+        ' busy state even when a setting fails.
+        SetPanelProgress("", False)
+        SetCursor(Cursors.Default)
+    End Sub
+
+    ' *********************************************************************************************
+    '
+    '
+    '
+    ' *********************************************************************************************
+    Private Sub CreateChart3dTypeMenus()
+
+        ' This guard makes repeated calls harmless. Without it, each call would add another Bar,
+        ' Scatter and Surface item and attach OnGraph3dType again, so one click would run it
+        ' several times. The fields are only assigned when the split button starts out empty.
+        Dim HasItems As Boolean = C1SplitButtonTypeGraph3D.Items.Count > 0
+
+        If HasItems Then
+            Exit Sub
+        End If
+
+        RBGraph3DTypeBar = New RibbonToggleButton
+        RBGraph3DTypeScatter = New RibbonToggleButton
+        RBGraph3DTypeSurface = New RibbonToggleButton
+
+        RBGraph3DTypeBar.Text = "Bar"
+        RBGraph3DTypeScatter.Text = "Scatter"
+        RBGraph3DTypeSurface.Text = "Surface"
+
+        ' The order of these Add calls sets the menu order: Bar, Scatter, Surface.
+        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeBar)
+        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeScatter)
+        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeSurface)
+
+        ' One handler serves all three buttons, and the clicked button arrives as sender.
+        AddHandler RBGraph3DTypeBar.Click, AddressOf OnGraph3dType
+        AddHandler RBGraph3DTypeScatter.Click, AddressOf OnGraph3dType
+        AddHandler RBGraph3DTypeSurface.Click, AddressOf OnGraph3dType
+    End Sub
+
+End Class

@@ -1,0 +1,203 @@
+Imports C1.Win.C1Ribbon
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.BIAnalysis.Segmentation
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IPivotTableEvents, IDistributionAnalysisEvents, IDAXTableEvents, IRankTrendTableEvents, ISQLTableEvents
+    Implements IPowerPanel, ISegmentationControlEvents
+
+    'DO NOT DELETE-------------------------------------------------------------------
+
+    Private Sub OnIconSetsClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If MySender Is Nothing Then Exit Sub
+
+            'Proceed only if there is a currently selected PT Cell
+            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            'Proceed only if the single cell is a measure
+            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If CurrentPivotTable Is Nothing Then Exit Sub
+            Dim MyMeasure As Olap.Data.PivotMeasure
+            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+            Dim MyDialog As DialogIconSetRules
+            MyDialog = New DialogIconSetRules(Me, CurrentPivotTable, MyMeasure)
+
+            ' Formatting is applied again only when the rules dialog returns OK. The Finally
+            ' disposes the dialog on OK, on cancel or on an exception.
+            Try
+                With MyDialog
+                    If .ShowDialog(Me) = DialogResult.OK Then
+                        CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.PivotTableSetMeasureFormatting, MyMeasure)
+                    End If
+                End With
+            Finally
+                If Not MyDialog Is Nothing Then MyDialog.Dispose()
+            End Try
+
+
+        Catch e2 As Exception
+        End Try
+    End Sub
+
+
+    Private Sub OnSelectedIconSets(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If MySender Is Nothing Then Exit Sub
+
+            'Proceed only if there is a currently selected PT Cell
+            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            'Proceed only if is a pivot measure
+            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+
+            If CurrentPivotTable Is Nothing Then Exit Sub
+            Dim MyMeasure As Olap.Data.PivotMeasure
+            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+
+            ' All three toggles are cleared first, so that after the resync below at most the one
+            ' matching the measure's scope stays checked.
+            RBIconSetsNone.Checked = False
+            RBIconSetsSeries.Checked = False
+            RBIconSetsSet.Checked = False
+
+            If MySender Is RBIconSetsNone Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveIconSet, CurrentPivotTable.SelectedObject)
+            ElseIf MySender Is RBIconSetsSeries Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSeries, CurrentPivotTable.SelectedObject)
+            ElseIf MySender Is RBIconSetsSet Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSet, CurrentPivotTable.SelectedObject)
+            ElseIf MySender Is RBIconSetsView Then
+                ' The View button applies no formatting. It shows the conditional explorer for
+                ' this measure and leaves before the toggle resync.
+                OnShowConditionalExplorer(Nothing, System.EventArgs.Empty)
+                Call ConditionalExplorer.NumberFormatPanel.Refresh(CurrentPivotTable, MyMeasure)
+                Exit Sub
+            End If
+
+            ' When the measure has no icon sets, all three scope toggles stay unchecked.
+            If MyMeasure.HasIconSets Then
+                RBIconSetsNone.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.None
+                RBIconSetsSeries.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.Series
+                RBIconSetsSet.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.[Set]
+            End If
+
+        Catch e2 As Exception
+        End Try
+    End Sub
+
+    Private Sub OnSelectedDataBars(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If MySender Is Nothing Then Exit Sub
+
+            'Proceed only if there is a currently selected PT Cell
+            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            'Proceed only if is a pivot measure
+            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If CurrentPivotTable Is Nothing Then Exit Sub
+            Dim MyMeasure As Olap.Data.PivotMeasure
+            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+
+            ' Cleared before applying so that the resync below leaves only the toggle matching the
+            ' measure's data bar scope checked.
+            RBDataBarsNone.Checked = False
+            RBDataBarsSeries.Checked = False
+            RBDataBarsSet.Checked = False
+
+            If MySender Is RBDataBarsNone Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveDatabar, CurrentPivotTable.SelectedObject)
+            ElseIf MySender Is RBDataBarsSeries Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSeries, CurrentPivotTable.SelectedObject)
+            ElseIf MySender Is RBDataBarsSet Then
+                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSet, CurrentPivotTable.SelectedObject)
+            End If
+
+            ' The data bar scope is read back from the measure after the operation, so the toggles
+            ' reflect what was actually applied.
+            RBDataBarsNone.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.None
+            RBDataBarsSeries.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.Series
+            RBDataBarsSet.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.[Set]
+
+        Catch e2 As Exception
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' While mvarFirstPass is True the colour pickers are being set up during loading, and that
+    ''' must not write colours into the selected measure.
+    ''' </summary>
+    Private Sub OnRBDataBarColorChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        If mvarFirstPass Then Exit Sub 'On startup do not respond to events
+        'Proceed only if there is a currently selected PT Cell
+        If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
+
+        If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+        'Check whether PT has selected measure
+        If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+
+        Dim MyMeasure As Olap.Data.PivotMeasure
+        MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+        'Check whether the measure has databar
+        If Not MyMeasure.HasDataBars Then Exit Sub
+        Dim MyBar As Olap.Data.PivotDataBar
+        MyBar = MyMeasure.DataBars
+
+        If Not MySender Is Nothing Then
+            Dim MyPT As PivotTable
+            Try
+                If MySender Is RCBDataBarsFillColor Then
+                    MyBar.FillColor = RCBDataBarsFillColor.Color
+                ElseIf MySender Is RCBDataBarsLineColor Then
+                    MyBar.BorderColor = RCBDataBarsLineColor.Color
+                End If
+                MyPT = CurrentPivotTable
+                ' The colour is written straight onto the measure's bar object, and this otherwise
+                ' empty BeginUpdate/EndUpdate pair is what makes the pivot table show the new
+                ' colour.
+                MyPT.BeginUpdate()
+                MyPT.EndUpdate()
+            Catch e2 As Exception
+            End Try
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns Nothing when there is no current sheet or the sheet has no DAX table.
+    ''' </summary>
+    Public ReadOnly Property DAXTable() As DAXTable
+        Get
+            Dim MySheet As CVReportSheet
+            MySheet = CurrentSheet
+            If MySheet Is Nothing Then
+                Return Nothing
+            End If
+            If MySheet.DAXTable Is Nothing Then
+                Return Nothing
+            End If
+            Return MySheet.DAXTable
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' DAX table events are accepted and ignored by this form.
+    ''' </summary>
+    Public Sub OnDAXTableEvents(ByRef MySender As DAXTable, ByVal MyProperty As DAXTableEvents, ByRef MyData As Object) Implements IDAXTableEvents.OnDAXTableEvents
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' Owned components are released only on an explicit Dispose. The base class is always
+        ' given the call.
+        If disposing AndAlso Not (components Is Nothing) Then
+            components.Dispose()
+        End If
+
+        MyBase.Dispose(disposing)
+    End Sub
+
+End Class

@@ -1,0 +1,175 @@
+Imports Cydalio.Win.Controls
+Imports Lormetro.Client
+Imports C1.Win.C1InputPanel.Input
+Imports C1.Win.C1InputPanel
+Imports Cydalio.OLAPServer
+Imports Cydalio.Win.OLAP.Association
+Imports Cydalio.Solutions.CV
+Imports Cydalio.Solutions.VW
+Imports Cydalio.Win.OLAP.Editors
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.OLAP.Association.Trend
+
+Partial Public Class PowerPanels
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IDAXTableEvents, Cydalio.Win.OLAP.IRankTrendTableEvents, IPowerPanel, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.ISQLTableEvents
+
+    Friend WithEvents MenuRankQuadrantGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCurrentMemberGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNewWindow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertOlapReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertOlapEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertSegmentation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertRankTrend As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertSqlQuery As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertDAXQuery As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertWebUrl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInsertRSReport As System.Windows.Forms.ToolStripMenuItem
+
+    ''' <summary>
+    ''' Rebuilds the header menu from scratch on every open. It returns early, leaving the menu as
+    ''' it was, when there is no active panel, no report sheet, no multi-report document or no
+    ''' clicked panel.
+    ''' </summary>
+    Friend Sub PreparePanelHeaderMenus(ByVal e As Cydalio.Win.Controls.CPHeaderClickEventArgs) Implements ISmartPanel.PreparePanelHeaderMenus
+        Dim smartPanel As Cydalio.Win.Controls.SmartPanel
+        Dim report As CVReportSheet
+        Dim multiReport As CVMultiReport
+        Dim pivotTable As Cydalio.Win.OLAP.PivotTable
+
+        Me.CreatePanelHeaderMenus()
+
+        Me.MenuPastePanel.Text = My.Resources.PastePanel
+        Me.MenuPastePanelMembers.Text = My.Resources.PastePanelMembers
+        Me.MenuPanelLinks.Text = My.Resources.PanelLinks
+        Me.MenuPanelActions.Text = My.Resources.PanelActions
+        MenuRankQuadrantGraph.Text = My.Resources.RankQuadrantGraph
+        MenuCurrentMemberGraph.Text = My.Resources.CurrentMemberGraph
+        MenuNewWindow.Text = My.Resources.NewWindow
+        Me.MenuRenamePanel.Text = My.Resources.RenamePanel
+        Me.MenuClosePanel.Text = My.Resources.ClosePanel
+        Me.MenuMaximizePanel.Text = My.Resources.MaximizePanel
+        Me.MenuCopyPanel.Text = My.Resources.CopyPanel
+        Me.MenuCopyPanelMembers.Text = My.Resources.CopyPanelMembers
+        MenuNewWindow.Text = My.Resources.NewWindow
+        MenuInsert.Text = My.Resources.Insert
+
+        ' CType passes Nothing through but throws if the active panel or editor is of another
+        ' type.
+        smartPanel = CType(Me.ActivePanel, Cydalio.Win.Controls.SmartPanel)
+        report = CType(Me.ActiveEditor, CVReportSheet)
+
+        If smartPanel Is Nothing Then
+            Return
+        End If
+
+        If report Is Nothing Then
+            Return
+        End If
+
+        multiReport = CType(report.Document, CVMultiReport)
+        If multiReport Is Nothing Then
+            Return
+        End If
+
+        If e.Panel Is Nothing Then
+            Return
+        End If
+
+        ' The same menu item objects are added again below. A ToolStripItem belongs to one
+        ' ToolStrip at a time, so adding it moves it here.
+        e.Panel.HeaderContextMenu.Items.Clear()
+
+        ' PreparePanelLinkMenus sets these flags, and the checks after it read them. They must
+        ' start disabled and empty, or items from the previous panel would stay.
+        Me.MenuPanelLinks.Enabled = False
+        Me.MenuPanelLinks.DropDownItems.Clear()
+        Me.MenuPanelActions.Enabled = False
+        Me.MenuPanelActions.DropDownItems.Clear()
+        MenuInsert.DropDownItems.Clear()
+        MenuRankQuadrantGraph.Enabled = False
+        MenuCurrentMemberGraph.DropDownItems.Clear()
+        MenuCurrentMemberGraph.Enabled = False
+
+        Me.MenuPastePanel.Enabled = HasContent(Me.CopiedPanel)
+        Me.MenuPastePanelMembers.Enabled = HasContent(Me.CopiedPanelMembers)
+        Me.MenuCopyPanel.Enabled = smartPanel.Controls.Count > 0
+        ' New Window is offered only when a copied panel with content exists.
+        MenuNewWindow.Enabled = Me.MenuPastePanel.Enabled
+
+        e.Panel.HeaderContextMenu.Items.Add(Me.MenuPastePanel)
+        e.Panel.HeaderContextMenu.Items.Add(Me.MenuPastePanelMembers)
+
+        If smartPanel.Controls.Count > 0 AndAlso Me.PanelCount > 2 Then
+            ' Matches only controls whose direct base type is PivotTable. A plain PivotTable, or a
+            ' class two levels down, is skipped.
+            If smartPanel.Controls(0).GetType().BaseType Is GetType(Cydalio.Win.OLAP.PivotTable) Then
+                pivotTable = CType(smartPanel.Controls(0), Cydalio.Win.OLAP.PivotTable)
+                If pivotTable.PivotQuery IsNot Nothing Then
+                    e.Panel.HeaderContextMenu.Items.Add(Me.MenuCopyPanelMembers)
+                End If
+            End If
+        End If
+
+        ' Members can be pasted only into an empty panel.
+        Me.MenuPastePanelMembers.Enabled = Me.MenuPastePanelMembers.Enabled AndAlso smartPanel.Controls.Count = 0
+
+        Me.PreparePanelLinkMenus()
+
+        If Me.MenuPanelLinks.Enabled OrElse Me.MenuPanelActions.Enabled Then
+            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Panel.HeaderContextMenu.Items.Add(Me.MenuPanelLinks)
+            e.Panel.HeaderContextMenu.Items.Add(Me.MenuPanelActions)
+        End If
+
+        ' Puts one separator before the graph group, whether one or both graph items are shown.
+        If MenuRankQuadrantGraph.Enabled Then
+            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Panel.HeaderContextMenu.Items.Add(MenuRankQuadrantGraph)
+            If MenuCurrentMemberGraph.Enabled Then
+                e.Panel.HeaderContextMenu.Items.Add(MenuCurrentMemberGraph)
+            End If
+        ElseIf MenuCurrentMemberGraph.Enabled Then
+            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Panel.HeaderContextMenu.Items.Add(MenuCurrentMemberGraph)
+        End If
+
+        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Panel.HeaderContextMenu.Items.Add(MenuNewWindow)
+        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Panel.HeaderContextMenu.Items.Add(MenuInsert)
+        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Panel.HeaderContextMenu.Items.Add(Me.MenuCopyPanel)
+
+        Me.MenuPastePanelMembers.Enabled = Me.MenuPastePanelMembers.Enabled AndAlso smartPanel.Controls.Count = 0
+        ' Inserting is allowed only into an empty panel. Otherwise the Insert drop-down stays
+        ' empty because it was cleared above.
+        MenuInsert.Enabled = smartPanel.Controls.Count = 0
+
+        If MenuInsert.Enabled Then
+            ' These inserts need more than two panels. For example, PanelCount = 2 leaves them
+            ' disabled, and 3 enables them.
+            MenuInsertOlapReport.Enabled = Me.PanelCount > 2
+            MenuInsertOlapEditor.Enabled = Me.PanelCount > 2
+            MenuInsertSegmentation.Enabled = Me.PanelCount > 2
+            MenuInsertRankTrend.Enabled = Me.PanelCount > 2
+            MenuInsertSqlQuery.Enabled = Me.PanelCount > 2
+            MenuInsertDAXQuery.Enabled = Me.PanelCount > 2
+
+            MenuInsert.DropDownItems.Add(MenuInsertOlapReport)
+            MenuInsert.DropDownItems.Add(MenuInsertOlapEditor)
+            MenuInsert.DropDownItems.Add(New System.Windows.Forms.ToolStripSeparator())
+            MenuInsert.DropDownItems.Add(MenuInsertSegmentation)
+            MenuInsert.DropDownItems.Add(MenuInsertRankTrend)
+            MenuInsert.DropDownItems.Add(New System.Windows.Forms.ToolStripSeparator())
+            MenuInsert.DropDownItems.Add(MenuInsertSqlQuery)
+            MenuInsert.DropDownItems.Add(MenuInsertDAXQuery)
+            MenuInsert.DropDownItems.Add(New System.Windows.Forms.ToolStripSeparator())
+            MenuInsert.DropDownItems.Add(MenuInsertWebUrl)
+            MenuInsert.DropDownItems.Add(MenuInsertRSReport)
+        End If
+    End Sub
+
+End Class

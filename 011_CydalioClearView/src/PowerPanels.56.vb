@@ -1,0 +1,277 @@
+Partial Public Class PowerPanels
+	Inherits C1.Win.C1Ribbon.C1RibbonForm
+	Implements Cydalio.Win.OLAP.IPivotTableEvents
+	Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+	Implements Cydalio.Win.OLAP.IDAXTableEvents
+	Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+	Implements IPowerPanel
+	Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+	Implements Cydalio.Win.OLAP.ISQLTableEvents
+
+	Private Sub OnMenuCopy(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+		' The menu's sender and args are not passed on. CopyDockControl always receives Nothing
+		' and EventArgs.Empty.
+		CopyDockControl(Nothing, System.EventArgs.Empty)
+	End Sub
+
+	Private Sub OnMenuPaste(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+		' As with copy, the paste handler always receives Nothing and EventArgs.Empty.
+		PasteDockControl(Nothing, System.EventArgs.Empty)
+	End Sub
+
+	Private Sub OnMenuEdit(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+		Dim MyPivots As Cydalio.Win.OLAP.PivotTable
+		Dim MyEditor As PowerMDXDesigner
+
+		MyPivots = GetSelectedPivotTable()
+		If (MyPivots Is Nothing) Then
+			Exit Sub
+		End If
+		' The editor is built from the pivot's DefaultDataSource, so the query is edited against
+		' that source.
+		MyEditor = New PowerMDXDesigner(Me, MyPivots.DefaultDataSource)
+		' Dispose runs in Finally, so the dialog is released even if initialisation throws.
+		Try
+			MyEditor.Initialise()
+			MyEditor.InitialisePivotTable(MyPivots)
+			MyEditor.ShowDialog(Me)
+			' The chart is applied only on confirmation. Cancelling leaves the pivot's chart as it
+			' was.
+			If MyEditor.IsOK Then
+				FlexGridSetGraphChart(MyPivots, MyEditor.GetGraphChart())
+			End If
+		Finally
+			If Not (MyEditor Is Nothing) Then MyEditor.Dispose()
+		End Try
+	End Sub
+
+	Private Sub OnPanelHeaderMenuClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+		Dim MyReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyParser As Cydalio.OlapParser.ParserBuilder
+		Dim MyRepSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyPivot As Cydalio.Olap.Data.PivotData
+		Dim MySegmentationSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MySAData As Cydalio.BIAnalysis.Segmentation.SAData
+		Dim MyRankSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyRankSA As Cydalio.BIAnalysis.RankStability.RSData
+		Dim MySQLSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MySQLData As Cydalio.Win.OLAP.SQLData
+		Dim MyDAXSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyDAXData As Cydalio.Win.OLAP.DAXData
+		Dim MyWebSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyWebURL As String
+		Dim MyEditorWebURL As DialogWebPageURL
+		Dim MyWebUri As System.Uri
+		Dim MyInsertSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyImageURL As String
+		Dim MyReportURL As String
+		Dim MyEditorImageURL As DialogReportPageURL
+		Dim MyScrollPanel As Cydalio.Win.Controls.SmartPanel
+		Dim MyScrollSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyData As Object
+		Dim MyParsedFlag As Boolean
+		Dim MyDesignPanel As Cydalio.Win.Controls.SmartPanel
+		Dim MyDesignSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyDesignData As Object
+		Dim MyInitialParse As Boolean
+
+		' A Nothing sender cannot match any menu field, so the handler returns first.
+		If MySender Is Nothing Then
+			Exit Sub
+		End If
+		' Each case compares the sender by reference to one menu field, and the first match wins.
+		' Any other sender, including ribbon buttons, falls to Case Else.
+		Select Case True
+			Case MySender Is MenuInsertOlapReport
+				MyReportSheet = GetSelectedReportSheet()
+				If (MyReportSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyParser = GetParserBuilder()
+				MyReportSheet.AddOlapReport(MyParser)
+			Case MySender Is MenuInsertOlapEditor
+				MyRepSheet = GetSelectedReportSheet()
+				If (MyRepSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyPivot = DockControlPivotData()
+				MyRepSheet.AddPivotData(MyPivot)
+			Case MySender Is MenuInsertSegmentation
+				MySegmentationSheet = GetSelectedReportSheet()
+				If (MySegmentationSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MySAData = DockControlSegmentation()
+				MySegmentationSheet.AddSegmentation(MySAData)
+			Case MySender Is MenuInsertRankTrend
+				MyRankSheet = GetSelectedReportSheet()
+				If (MyRankSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyRankSA = DockControlRankSA()
+				MyRankSheet.AddGraphData(MyRankSA)
+			Case MySender Is MenuInsertSqlQuery
+				MySQLSheet = GetSelectedReportSheet()
+				If (MySQLSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MySQLData = DockControlSQLData()
+				MySQLSheet.AddSQLData(MySQLData)
+			Case MySender Is MenuInsertDAXQuery
+				MyDAXSheet = GetSelectedReportSheet()
+				If (MyDAXSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyDAXData = DockControlDAXData()
+				MyDAXSheet.AddDAXData(MyDAXData)
+			Case MySender Is MenuInsertWebUrl
+				MyWebSheet = GetSelectedReportSheet()
+				If (MyWebSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyWebURL = String.Empty
+				MyEditorWebURL = New DialogWebPageURL(Localization)
+				Try
+					MyEditorWebURL.ShowDialog(Me)
+					' The result is read before the Finally block disposes the dialog.
+					If MyEditorWebURL.IsOK Then
+						MyWebURL = MyEditorWebURL.WebURL
+					End If
+				Finally
+					If Not (MyEditorWebURL Is Nothing) Then MyEditorWebURL.Dispose()
+				End Try
+				' Cancelling the dialog leaves the URL empty, so the sheet's current page is kept.
+				If Not String.IsNullOrEmpty(MyWebURL) Then
+					' System.Uri(String) throws UriFormatException for malformed or relative text.
+					' In that case WebPageURL is not assigned.
+					Try
+						MyWebUri = New System.Uri(MyWebURL)
+						MyWebSheet.WebPageURL = MyWebUri
+					Catch MyErr As System.Exception
+					End Try
+				End If
+			Case MySender Is MenuInsertRSReport
+				MyInsertSheet = GetSelectedReportSheet()
+				If (MyInsertSheet Is Nothing) Then
+					Exit Sub
+				End If
+				MyReportURL = String.Empty
+				MyImageURL = String.Empty
+				MyEditorImageURL = New DialogReportPageURL(Localization)
+				Try
+					MyEditorImageURL.ShowDialog(Me)
+					If MyEditorImageURL.IsOK Then
+						MyReportURL = MyEditorImageURL.ReportURL
+						MyImageURL = MyEditorImageURL.ImageURL
+					End If
+				Finally
+					If Not (MyEditorImageURL Is Nothing) Then MyEditorImageURL.Dispose()
+				End Try
+				' The report is added only when both URLs are non-empty. A cancelled dialog leaves
+				' both empty.
+				If String.IsNullOrEmpty(MyReportURL) Then
+					Exit Sub
+				End If
+				If String.IsNullOrEmpty(MyImageURL) Then
+					Exit Sub
+				End If
+				MyInsertSheet.AddReportingServicesReport(MyReportURL, MyImageURL)
+			Case MySender Is MenuRankQuadrantGraph
+				MyData = Nothing
+				MyParsedFlag = False
+				' GetType() Is checks the exact type, so a subclass of these controls matches no
+				' branch. Its Tag is never read, and the handler exits below.
+				If MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
+					MyData = CType(MySender, C1.Win.C1Ribbon.RibbonButton).Tag
+					MyParsedFlag = True
+				ElseIf MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonSplitButton) Then
+					MyData = CType(MySender, C1.Win.C1Ribbon.RibbonSplitButton).Tag
+					MyParsedFlag = True
+				ElseIf MySender.GetType() Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+					MyData = CType(MySender, System.Windows.Forms.ToolStripMenuItem).Tag
+					MyParsedFlag = False
+				End If
+				If MyData Is Nothing Then
+					Exit Sub
+				End If
+				MyScrollSheet = GetSelectedReportSheet()
+				If MyScrollSheet Is Nothing Then
+					Exit Sub
+				End If
+				MyScrollPanel = GetDockControl()
+				If MyScrollPanel Is Nothing Then
+					Exit Sub
+				End If
+				' A graph is only inserted into an empty panel. A panel that already holds a
+				' control is left unchanged.
+				If MyScrollPanel.Controls.Count > 0 Then
+					Exit Sub
+				End If
+				' This is an exact type match. A Tag of any other type, including a derived query
+				' type, adds nothing.
+				If MyData.GetType() Is GetType(Cydalio.BIAnalysis.RankStability.RankQuadrantGraphQuery) Then
+					MyScrollSheet.AddRankQuadrantGraph(CType(MyData, Cydalio.BIAnalysis.RankStability.RankQuadrantGraphQuery))
+				End If
+			Case Else
+				MyDesignData = Nothing
+				MyInitialParse = False
+				If MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
+					MyDesignData = CType(MySender, C1.Win.C1Ribbon.RibbonButton).Tag
+					MyInitialParse = True
+				ElseIf MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonSplitButton) Then
+					MyDesignData = CType(MySender, C1.Win.C1Ribbon.RibbonSplitButton).Tag
+					MyInitialParse = True
+				ElseIf MySender.GetType() Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+					MyDesignData = CType(MySender, System.Windows.Forms.ToolStripMenuItem).Tag
+					MyInitialParse = False
+				End If
+				If MyDesignData Is Nothing Then
+					Exit Sub
+				End If
+				MyDesignSheet = GetSelectedReportSheet()
+				If MyDesignSheet Is Nothing Then
+					Exit Sub
+				End If
+				MyDesignPanel = GetDockControl()
+				If MyDesignPanel Is Nothing Then
+					Exit Sub
+				End If
+				' As with the quadrant graph, the pivot graph goes only into a panel with no child
+				' controls.
+				If MyDesignPanel.Controls.Count > 0 Then
+					Exit Sub
+				End If
+				' Only a Tag whose exact type is PivotGraphQuery adds a graph. Any other Tag
+				' object is ignored without notice.
+				If MyDesignData.GetType() Is GetType(Cydalio.Solutions.PivotGraphQuery) Then
+					MyDesignSheet.AddPivotGraph(CType(MyDesignData, Cydalio.Solutions.PivotGraphQuery))
+				End If
+		End Select
+	End Sub
+
+	Private Sub OnMenuClear(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+		Dim MyPanel As Cydalio.Win.Controls.SmartPanel
+		Dim MyReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet
+		Dim MyPivots As Cydalio.Win.OLAP.Source.CVMultiReport
+
+		' Both lookups run before either result is checked.
+		MyPanel = GetDockControl()
+		MyReportSheet = GetSelectedReportSheet()
+		If MyPanel Is Nothing Then
+			Exit Sub
+		End If
+		If MyReportSheet Is Nothing Then
+			Exit Sub
+		End If
+		' Clearing only applies to sheets that GetOLAPReportSheet resolves to a CVMultiReport.
+		MyPivots = GetOLAPReportSheet(MyReportSheet)
+		If MyPivots Is Nothing Then
+			Exit Sub
+		End If
+		' An empty panel has no layout to clear.
+		If MyPanel.Controls.Count <= 0 Then
+			Exit Sub
+		End If
+		FlexGridLayoutAreaClear(MyReportSheet, MyPanel, True)
+	End Sub
+End Class

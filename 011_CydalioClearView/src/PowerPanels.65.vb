@@ -1,0 +1,107 @@
+#Region " Imports "
+
+Imports System.Drawing.Printing
+
+Imports C1.Win.C1Ribbon
+
+Imports Cydalio.Win.OLAP
+Imports Cydalio.BIAnalysis.Segmentation
+
+#End Region
+
+Partial Public Class PowerPanels
+	Inherits C1.Win.C1Ribbon.C1RibbonForm
+	Implements IPivotTableEvents, IDistributionAnalysisEvents, IDAXTableEvents, IRankTrendTableEvents, IPowerPanel, ISegmentationControlEvents, ISQLTableEvents
+
+#Region " Page Setup "
+
+	Private Sub LongPrintOperation(ByVal MySender As Object, ByVal e As C1.C1Preview.LongOperationEventArgs)
+
+	End Sub
+
+#Region " Page Setup "
+
+	''' <summary>
+	''' Pushes the ribbon margins into MyPageSettings, shows the dialog on a copy, then syncs
+	''' margins and orientation buttons back from it.
+	''' </summary>
+	Private Sub OnMenuPageSetup(ByVal MySender As Object, ByVal e As EventArgs)
+
+		SetWaitCursor()
+
+		Try
+			Using CreatePageSetup As New PageSetupDialog
+
+				' Selects normally what you set as default.
+				CreatePageSetup.AllowMargins = True
+
+				Dim PageSetupResult As System.Windows.Forms.DialogResult
+
+				' A negative box value is skipped, so the margin already in MyPageSettings is
+				' kept for that side.
+				If RNBMarginsTop.Value >= 0 Then
+					MyPageSettings.Margins.Top = ToPrinterUnits(CSng(RNBMarginsTop.Value))
+				End If
+				If RNBMarginsBottom.Value >= 0 Then
+					MyPageSettings.Margins.Bottom = ToPrinterUnits(CSng(RNBMarginsBottom.Value))
+				End If
+				If RNBMarginsLeft.Value >= 0 Then
+					MyPageSettings.Margins.Left = ToPrinterUnits(CSng(RNBMarginsLeft.Value))
+				End If
+				If RNBMarginsRight.Value >= 0 Then
+					MyPageSettings.Margins.Right = ToPrinterUnits(CSng(RNBMarginsRight.Value))
+				End If
+
+				' The dialog edits a clone, so Cancel leaves MyPageSettings as the ribbon
+				' boxes set it, and values are copied back only on OK.
+				CreatePageSetup.PageSettings = CType(MyPageSettings.Clone, PageSettings)
+
+				' Store What we get from the dialog box
+				' Lets your setting be displayed when setting is changed.
+				PageSetupResult = CreatePageSetup.ShowDialog(Me)
+
+				If PageSetupResult = System.Windows.Forms.DialogResult.OK Then
+
+					' Only orientation and the four margins are taken from the dialog; any
+					' other choice made there is not kept.
+					MyPageSettings.Landscape = CreatePageSetup.PageSettings.Landscape
+					MyPageSettings.Margins.Top = CreatePageSetup.PageSettings.Margins.Top
+					MyPageSettings.Margins.Bottom = CreatePageSetup.PageSettings.Margins.Bottom
+					MyPageSettings.Margins.Left = CreatePageSetup.PageSettings.Margins.Left
+					MyPageSettings.Margins.Right = CreatePageSetup.PageSettings.Margins.Right
+
+					' The boxes are refilled through FromPrinterUnits, matching the
+					' ToPrinterUnits used when they were read above.
+					RNBMarginsTop.Value = FromPrinterUnits(MyPageSettings.Margins.Top)
+					RNBMarginsBottom.Value = FromPrinterUnits(MyPageSettings.Margins.Bottom)
+					RNBMarginsLeft.Value = FromPrinterUnits(MyPageSettings.Margins.Left)
+					RNBMarginsRight.Value = FromPrinterUnits(MyPageSettings.Margins.Right)
+
+					' Both buttons come from the one Landscape flag, so exactly one of them
+					' ends up pressed.
+					RTBPrintPortrait.Pressed = Not MyPageSettings.Landscape
+					RTBPrintLandscape.Pressed = MyPageSettings.Landscape
+
+				End If
+
+			End Using
+
+		Catch ex As Exception
+
+		End Try
+
+	End Sub
+
+	Private Sub OnMenuPrintDocument(ByVal MySender As Object, ByVal e As EventArgs)
+
+		SetWaitCursor()
+
+		PrintReport()
+
+	End Sub
+
+#End Region
+
+#End Region
+
+End Class

@@ -1,0 +1,6 @@
+Partial Public Class PowerPanels
+
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+
+End Class

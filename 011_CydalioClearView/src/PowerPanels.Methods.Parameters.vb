@@ -1,0 +1,183 @@
+Imports Cydalio.BIAnalysis
+
+Imports Cydalio.DB
+Imports Cydalio.DB.DBSchema
+
+
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+
+Imports C1.Win.C1Report
+Imports C1.Win.C1FlexGrid
+
+
+Imports Cydalio.DB.OlapServer
+
+Partial Public Class PowerPanels
+  Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+#Region "Parameter Handling"
+
+  Friend Sub OnPanelchanged(ByRef MySender As Cydalio.Win.Controls.SmartPanel) Implements ISmartPanel.OnPanelchanged
+    Dim myPivotTable As PivotTable
+
+    SetStatusBarMenus()
+    InitialiseExplorers()
+    myPivotTable = ActivePivotTable
+    If myPivotTable IsNot Nothing Then
+      ' The parameters strip is shown only when the pivot table has parameters.
+      If myPivotTable.HasParameters Then
+        ShowParametersStrip(False)
+      End If
+      ' The ribbon is set up only after the pivot table has been executed.
+      If myPivotTable.IsExecuted Then
+        InitialiseRibbon()
+      End If
+    End If
+  End Sub
+
+  Private Sub OnMenuCreateParameter(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Dim myPivotTable As PivotTable = ActivePivotTable
+    Dim MyCurrentReport As Solutions.IQuery = Nothing
+    Dim Ok As Boolean = False
+
+    If Not (myPivotTable Is Nothing) Then
+      MyCurrentReport = myPivotTable
+    End If
+
+    If MyCurrentReport IsNot Nothing Then
+      Using myParam As New DialogParameter(MyCurrentReport, Solution)
+        AddHandler myParam.OnNewDataSource, AddressOf OnParameterNewDataSource
+        myParam.PowerPanel = Me
+        Ok = myParam.ShowForm()
+      End Using
+      ' Parameters are activated only if the dialog returned True, after the dialog has been
+      ' disposed.
+      If Ok Then
+        DoActivateParameters(MyCurrentReport)
+      End If
+    End If
+  End Sub
+
+
+#Region "Parameters In Panels"
+  Private Sub InitialiseActivePanelParametersMenus(ByVal MyPivotTable As Solutions.IQuery)
+    Dim myParam As Solutions.PivotParameter
+    Dim myExec As CVRibbonButton
+    Dim myEdit As CVRibbonButton
+    Dim myRemove As CVRibbonButton
+
+    ' Both menus and the toolbar list are cleared first so that repeated calls rebuild them
+    ' instead of adding duplicate buttons.
+    SmartPanelsStrip.Visible = True
+    PrimaryParameters.Items.Clear()
+    SecondaryParameters.Items.Clear()
+    SmartPanels.ToolBars.Clear()
+    PrimaryParameters.Text = "Edit"
+    SecondaryParameters.Text = "Remove"
+
+    If MyPivotTable.Parameters.Count > 0 Then
+      For Each myParam In MyPivotTable.Parameters
+        myEdit = New CVRibbonButton
+        myRemove = New CVRibbonButton
+        myEdit.Text = myParam.Name
+        myRemove.Text = myParam.Name
+        ' The parameter goes in Tag so the Edit and Remove click handlers can tell which parameter
+        ' was chosen.
+        myEdit.Tag = myParam
+        myRemove.Tag = myParam
+
+        PrimaryParameters.Items.Add(myEdit)
+
+        SecondaryParameters.Items.Add(myRemove)
+
+        AddHandler myEdit.Click, AddressOf OnMenuParameterEdit
+        AddHandler myRemove.Click, AddressOf OnMenuParameterRemove
+      Next
+
+      For Each myPanelParam As Solutions.PivotParameter In MyPivotTable.Parameters
+        SmartPanels.ToolBars.Add(GetParameterToolBar(myPanelParam, False, Nothing))
+      Next
+    End If
+
+    ' The separator and "View Report" button are added only when at least one parameter toolbar
+    ' exists.
+    If SmartPanels.ToolBars.Count > 0 Then
+      SmartPanels.ToolBars.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+      myExec = New CVRibbonButton("View Report")
+      myExec.TextImageRelation = C1.Win.C1Ribbon.TextImageRelation.ImageAboveText
+      AddHandler myExec.Click, AddressOf OnMenuParameterExecute
+
+      SmartPanels.ToolBars.Add(myExec)
+    End If
+
+    ' Empty Edit and Remove menus are hidden rather than shown blank.
+    PrimaryParameters.Visible = PrimaryParameters.Items.Count > 0
+    SecondaryParameters.Visible = SecondaryParameters.Items.Count > 0
+    ParameterManager.Visible = SmartPanelsStrip.Visible
+  End Sub
+
+  Private Function IsParameterInLinkedList(ByVal MyID As String) As Boolean
+    Dim MyDoc As IBaseDocument = CurrentDocument
+    Dim MyCountParams As Boolean = False
+    Dim myLinkedParameter As Solutions.LinkedParameter
+    Dim MyResult As Boolean = False
+    Dim MyResultFound As Boolean = False
+    ' With no document or no linked parameters, the result stays False.
+    If MyDoc IsNot Nothing Then
+      If MyDoc.LinkedParameters.Count > 0 Then
+        MyCountParams = True
+      End If
+    End If
+    If MyCountParams Then
+      For Each myLinkedParameter In MyDoc.LinkedParameters
+        ' The loop stops at the first matching ID.
+        MyResultFound = myLinkedParameter.ID = MyID
+        If MyResultFound Then
+          MyResult = True
+          Exit For
+        End If
+      Next
+    End If
+    Return MyResult
+  End Function
+
+  Private Sub InitialiseLinkedParametersMenus()
+    Dim myDoc As IBaseDocument = CurrentDocument
+    Dim myLinkedParameter As Solutions.LinkedParameter
+    Dim MyParam As Solutions.PivotParameter
+    Dim myNew As CVRibbonButton
+    Dim myCreate As Boolean = False
+
+    ' Cleared even when there is no document, so toolbars from the previous document do not
+    ' linger.
+    LinkedParameters.ToolBars.Clear()
+
+    If myDoc IsNot Nothing AndAlso myDoc.LinkedParameters.Count > 0 Then
+      myCreate = True
+    End If
+
+    If myCreate Then
+      For Each myLinkedParameter In myDoc.LinkedParameters
+        ' Linked entries whose ID gives Nothing here are skipped and get no toolbar.
+        MyParam = myDoc.Parameters(myLinkedParameter.ID)
+        If MyParam IsNot Nothing Then
+          LinkedParameters.ToolBars.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.Parameters))
+        End If
+      Next
+
+      If SmartPanels.ToolBars.Count > 0 Then
+        LinkedParameters.ToolBars.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        myNew = New CVRibbonButton("View Report")
+        myNew.TextImageRelation = C1.Win.C1Ribbon.TextImageRelation.ImageAboveText
+        AddHandler myNew.Click, AddressOf OnMenuParameterExecuteLinked
+        LinkedParameters.ToolBars.Add(myNew)
+      End If
+    End If
+  End Sub
+
+#End Region
+
+#End Region
+
+End Class

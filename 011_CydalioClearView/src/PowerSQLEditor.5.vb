@@ -1,0 +1,278 @@
+Imports PowerPanels.DBServers.DBServer
+Imports PowerPanels.DBServers
+
+Imports Cydalio.Common.SmartLog
+Imports Cydalio.Common.Reflection
+Imports Cydalio.Common.SmartStatus
+Imports Cydalio.Common.Strings
+Imports Cydalio.Common.Enumeration
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Security
+Imports Cydalio.Common.Network
+Imports Cydalio.Common.Productivity
+Imports Cydalio.Common.ServiceModel
+Imports Cydalio.Common.Forms
+Imports Cydalio.Common.CSPES.FormsEngine
+Imports Cydalio.Common.FileSystem
+Imports Cydalio.Common.Resources
+
+Imports Cydalio.Win.Controls.CSPES.FormsEngineConstants
+
+Imports Cydalio.Win.Common
+Imports Cydalio.Win.Common.Utilities
+Imports Cydalio.Win.Common.ClientServer
+
+Imports Cydalio.Win.Controls
+
+Imports Cydalio.Solutions
+Imports Cydalio.Solutions.DataTypeResolver
+Imports Cydalio.Solutions.Schema
+
+Imports Cydalio.Win.Servers
+
+Imports Cydalio.Win.Servers.ClientServer
+Imports Cydalio.Win.SQL.OLAP
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.SQL
+
+Imports C1.Win.C1FlexGrid
+
+Imports CTwoStep = Cydalio.Win.SQL.CTwoStepSource
+Imports ISource = Cydalio.Win.OLAP.ISource
+Imports Source = Cydalio.Win.OLAP.Source
+
+Partial Public Class PowerSQLEditor
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.ISQLTableEvents, Cydalio.Common.ISuperToolTip, Cydalio.Common.IColorSchema, Cydalio.Common.ILicense, Cydalio.Common.IImageList, IStatusBar
+
+#Region "Custom Events"
+
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        Dim myDataObject As IDataObject
+        Try
+            'Edit
+            RBSelectAll.Enabled = (Me.txtSQLCommand.Text.Length > 0)
+            RBClear.Enabled = (Me.txtSQLCommand.Text.Length > 0)
+            ' Paste starts off so that it stays disabled if reading the clipboard below throws
+            ' and the catch swallows the error.
+            RBPaste.Enabled = False
+            RBUndo.Enabled = Me.txtSQLCommand.Document.UndoRedo.CanUndo
+            RBRedo.Enabled = Me.txtSQLCommand.Document.UndoRedo.CanRedo
+
+            'Command
+            RBExecute.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboServer.Text.Length > 0)
+            ' Only the selected text runs, so with nothing selected the run buttons stay
+            ' disabled even when the editor holds a query.
+            RBExecuteToTable.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboTable.Text.Length > 0)
+            RBAppendToTable.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboTable.Text.Length > 0)
+            ' Parse and Excel copy Execute's state, so these lines must stay after
+            ' RBExecute.Enabled is set.
+            RBParse.Enabled = Me.RBExecute.Enabled
+            RBExecuteToExcel.Enabled = Me.RBExecute.Enabled
+
+            myDataObject = Clipboard.GetDataObject()
+            RBPaste.Enabled = myDataObject.GetDataPresent(DataFormats.Text)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Public Sub SetCursor(ByVal MyCursor As System.Windows.Forms.Cursor) Implements IStatusBar.SetCursor
+        Me.Cursor = MyCursor
+    End Sub
+
+    Public ReadOnly Property Caller As IPowerPanel
+        Get
+            Return mvarCaller
+        End Get
+    End Property
+
+    Public ReadOnly Property DataSource As Cydalio.Solutions.DataSource
+        Get
+            Return mvarDataSource
+        End Get
+    End Property
+
+    Public Overridable ReadOnly Property IsNew As Boolean Implements Cydalio.Win.OLAP.ISQLTableEvents.IsNew
+        Get
+            Return mvarIsNew
+        End Get
+    End Property
+
+    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable
+        Get
+            If mvarSqlTable Is Nothing Then
+                ' The table is created once, on first access. DataSource must already be set,
+                ' because its Name is read here.
+                mvarSqlTable = New Cydalio.Win.OLAP.SQLTable(Me.DataSource, Me.ErrFile, Me.DataSource.Name)
+                mvarSqlTable.Initialise()
+                mvarSqlTable.ImageList = Me.ImageList
+                mvarSqlTable.VisualStyle = Me.ColorSchema.VisualStyle
+                mvarSqlTable.Parent = Me.pnlSQLTable
+                Me.pnlSQLTable.Controls.Add(mvarSqlTable)
+            End If
+            Return mvarSqlTable
+        End Get
+    End Property
+
+    Public Sub OnSQLTableEvents(ByRef MySender As Cydalio.Win.OLAP.SQLTable, ByVal MyProperty As Cydalio.Win.OLAP.SQLTableEvents, ByRef MyData As Object) Implements Cydalio.Win.OLAP.ISQLTableEvents.OnSQLTableEvents
+        Dim myPanelText As String, mySmartPanel As Cydalio.Win.Controls.SmartPanel, myApplicationError As Cydalio.Common.ErrorInfo.ApplicationError
+        Dim myIsValid As Boolean
+
+        If MySender Is Nothing Then Return
+        If MySender.Parent Is Nothing Then Return
+        ' The type check is exact, so a sender hosted in a subclass of SmartPanel is ignored.
+        ' A panel with empty text also ignores every event.
+        If MySender.Parent.GetType IsNot GetType(Cydalio.Win.Controls.SmartPanel) Then Return
+        mySmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
+        myPanelText = mySmartPanel.Text
+        If String.IsNullOrEmpty(myPanelText) Then Return
+
+        Select Case MyProperty
+            Case SQLTableEvents.IssueError
+                myIsValid = (MyData IsNot Nothing)
+                If (myIsValid) Then
+                    myApplicationError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
+                    myIsValid = Not String.IsNullOrEmpty(myApplicationError.Description)
+                    If (myIsValid) Then
+                        MessageBox.Show(myApplicationError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    End If
+                End If
+                ' Progress is cleared whether or not an error message was shown.
+                SetPanelProgress(String.Empty, False)
+            Case SQLTableEvents.SqlCommand
+                SetPanelProgress(String.Empty, False)
+            Case SQLTableEvents.ErrMessage
+                SetPanelProgress(String.Empty, False)
+            ' Preparing leaves the current progress text as it is.
+            Case SQLTableEvents.Preparing
+            Case SQLTableEvents.Executing
+                SetPanelProgress("Executing query...", True)
+            Case SQLTableEvents.Analysing
+                SetPanelProgress("Analyzing query...", True)
+            Case SQLTableEvents.Displaying
+                SetPanelProgress("Displaying...", True)
+            Case SQLTableEvents.Cancel
+                SetPanelProgress("Cancelling query...", True)
+            Case SQLTableEvents.Finished
+                SetPanelProgress(String.Empty, False)
+        End Select
+    End Sub
+
+#End Region
+
+#Region "Ribbon Events"
+
+    Private Sub OnRBSelectedDB(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim myItemText As String, myDatabase As DBDatabase, myCommand As CVRibbonButton, myIsValid As Boolean
+
+        If MySender Is Nothing Then Return
+        If MySender.GetType IsNot GetType(CVRibbonButton) Then Return
+        myCommand = CType(MySender, CVRibbonButton)
+        If myCommand.Tag Is Nothing Then Return
+        ' Only a tag whose type derives directly from DBDatabase passes. A plain DBDatabase
+        ' instance or a deeper subclass returns here, and Execute, OnRBExecute, DatabaseName
+        ' and DBDatabase apply the same rule.
+        If myCommand.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
+        myDatabase = CType(myCommand.Tag, DBDatabase)
+
+        myItemText = myDatabase.Name
+        ' Long names are cut for the ribbon. A 25-character name shows its first 20 characters
+        ' plus "...", 23 in all. The full database stays in Tag.
+        myIsValid = (myItemText.Length > 20)
+        If (myIsValid) Then
+            Me.RBDropDownDatabase.Text = myItemText.Substring(0, Math.Min(20, myItemText.Length)) & "..."
+        Else
+            Me.RBDropDownDatabase.Text = myDatabase.Name
+        End If
+        Me.RBDropDownDatabase.Tag = myDatabase
+        ' Refresh the button states now that the target database has changed.
+        Me.InitialiseRibbon()
+    End Sub
+
+    Private Sub Execute()
+        Dim mySqlCommand As String, myDatabase As DBDatabase
+
+        If Me.RBDropDownDatabase.Tag Is Nothing Then Return
+        If Me.RBDropDownDatabase.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
+        mySqlCommand = Me.txtSQLCommand.SelectedText
+        If String.IsNullOrEmpty(mySqlCommand) Then Return
+        myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
+        Try
+            ' This runs on the calling thread. Any exception from Exec ends in the catch below
+            ' with no message to the user.
+            myDatabase.Exec(mySqlCommand)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+
+    Private Sub OnRBExecute(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim mySqlCommand As String, myDatabase As DBDatabase
+
+        If Me.RBDropDownDatabase.Tag Is Nothing Then Return
+        If Me.RBDropDownDatabase.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
+        mySqlCommand = Me.txtSQLCommand.SelectedText
+        If String.IsNullOrEmpty(mySqlCommand) Then Return
+        myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
+        ' The query runs in the background through SQLDB. When SQLDB is not set, the click
+        ' does nothing.
+        If Me.SQLDB IsNot Nothing Then
+            Me.SQLDB.StartAsync(myDatabase, mySqlCommand)
+        End If
+    End Sub
+
+#End Region
+
+#Region "Fields"
+
+    Public ReadOnly Property SQLCommand As String
+        Get
+            ' This is empty when nothing is selected, even if the editor holds text.
+            Return Me.txtSQLCommand.SelectedText
+        End Get
+    End Property
+
+
+    Public ReadOnly Property DatabaseName As String
+        Get
+            Dim myOutput As String, myDatabase As DBDatabase, myIsValid As Boolean
+            ' An empty string means no database has been chosen, or the tag failed the
+            ' base-type rule.
+            myIsValid = (Me.RBDropDownDatabase.Tag IsNot Nothing AndAlso Me.RBDropDownDatabase.Tag.GetType.BaseType Is GetType(DBDatabase))
+            If (myIsValid) Then
+                myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
+                myOutput = myDatabase.Name
+            Else
+                myOutput = String.Empty
+            End If
+            Return myOutput
+        End Get
+    End Property
+
+    Public ReadOnly Property DialogOk As Boolean
+        Get
+            Return mvarDialogOk
+        End Get
+    End Property
+
+    Public ReadOnly Property DBDatabase As PowerPanels.DBServers.DBDatabase
+        Get
+            Dim myDatabase As PowerPanels.DBServers.DBDatabase, myIsValid As Boolean
+            ' This returns Nothing under the same conditions in which DatabaseName returns an
+            ' empty string.
+            myIsValid = (Me.RBDropDownDatabase.Tag IsNot Nothing AndAlso Me.RBDropDownDatabase.Tag.GetType.BaseType Is GetType(PowerPanels.DBServers.DBDatabase))
+            If (myIsValid) Then
+                myDatabase = CType(Me.RBDropDownDatabase.Tag, PowerPanels.DBServers.DBDatabase)
+            Else
+                myDatabase = Nothing
+            End If
+            Return myDatabase
+        End Get
+    End Property
+
+#End Region
+
+End Class

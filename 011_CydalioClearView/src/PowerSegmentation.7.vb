@@ -1,0 +1,298 @@
+Imports Cydalio.BIAnalysis.Segmentation
+
+Imports Cydalio.Olap.Data
+Imports C1.C1Excel
+
+Imports Cydalio.Win.Controls
+
+Partial Public Class PowerSegmentation
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements ISegmentationControlEvents, Cydalio.Common.ISuperToolTip, IDesignOlapReport, IStatusBar,
+               Cydalio.Common.ILocalization, Cydalio.Common.ILicense, Cydalio.Common.IImageList, Cydalio.Common.IColorSchema
+
+    Friend Sub PrepareSegmentationAnalysisMenus()
+        Dim DataAvailable As Boolean
+
+        DataAvailable = (Me.RGSegmentationAnalysisSettings.Items.Count > 0)
+        ' The group is filled only once. A repeat call leaves the existing items alone and does
+        ' not attach the ValueChanged handlers a second time.
+        If DataAvailable Then Exit Sub
+
+        Me.RMSegmentationAnalysisNodeSize = New C1.Win.C1Ribbon.RibbonMenu()
+        Me.RTGABCAnalysisNodeSize = New C1.Win.C1Ribbon.RibbonToggleGroup()
+        Me.RTBABCAnalysisNodeSizeSmall = New C1.Win.C1Ribbon.RibbonToggleButton()
+        Me.RTBABCAnalysisNodeSizeMedium = New C1.Win.C1Ribbon.RibbonToggleButton()
+        Me.RTBABCAnalysisNodeSizeLarge = New C1.Win.C1Ribbon.RibbonToggleButton()
+        Me.NMBSegmentationMaxNodes = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.NMBSegmentationMaxMembers = New C1.Win.C1Ribbon.RibbonNumericBox()
+        ' 
+        ' RMSegmentationAnalysisNodeSize
+        ' 
+        Me.RMSegmentationAnalysisNodeSize.Items.Add(Me.RTGABCAnalysisNodeSize)
+        Me.RMSegmentationAnalysisNodeSize.Name = "RMSegmentationAnalysisNodeSize"
+        Me.RMSegmentationAnalysisNodeSize.Text = "Node Size"
+        ' 
+        ' RTGABCAnalysisNodeSize
+        ' 
+        Me.RTGABCAnalysisNodeSize.Items.Add(Me.RTBABCAnalysisNodeSizeSmall)
+        Me.RTGABCAnalysisNodeSize.Items.Add(Me.RTBABCAnalysisNodeSizeMedium)
+        Me.RTGABCAnalysisNodeSize.Items.Add(Me.RTBABCAnalysisNodeSizeLarge)
+        Me.RTGABCAnalysisNodeSize.Name = "RTGABCAnalysisNodeSize"
+        ' 
+        ' RTBABCAnalysisNodeSizeSmall
+        ' 
+        Me.RTBABCAnalysisNodeSizeSmall.Name = "RTBABCAnalysisNodeSizeSmall"
+        Me.RTBABCAnalysisNodeSizeSmall.Text = "Small"
+        ' 
+        ' RTBABCAnalysisNodeSizeMedium
+        ' 
+        Me.RTBABCAnalysisNodeSizeMedium.Name = "RTBABCAnalysisNodeSizeMedium"
+        Me.RTBABCAnalysisNodeSizeMedium.Text = "Medium"
+        ' 
+        ' RTBABCAnalysisNodeSizeLarge
+        ' 
+        Me.RTBABCAnalysisNodeSizeLarge.Name = "RTBABCAnalysisNodeSizeLarge"
+        Me.RTBABCAnalysisNodeSizeLarge.Text = "Large"
+        ' 
+        ' NMBSegmentationMaxNodes
+        ' 
+        Me.NMBSegmentationMaxNodes.Label = "Max Nodes    "
+        ' The Decimal built from the four-integer array is 6 with scale 0. The minimum and the
+        ' starting value are both 6.
+        Me.NMBSegmentationMaxNodes.Minimum = New [Decimal](New Integer() {6, 0, 0, 0})
+        Me.NMBSegmentationMaxNodes.Value = 6
+        Me.NMBSegmentationMaxNodes.Name = "RBSegmentationMaxNodes"
+        ' 
+        ' NMBSegmentationMaxMembers
+        ' 
+        Me.NMBSegmentationMaxMembers.Label = "Max Members"
+        ' The range is 100 to 10000, starting at 500.
+        Me.NMBSegmentationMaxMembers.Maximum = New [Decimal](New Integer() {10000, 0, 0, 0})
+        Me.NMBSegmentationMaxMembers.Minimum = New [Decimal](New Integer() {100, 0, 0, 0})
+        Me.NMBSegmentationMaxMembers.Value = 500
+        Me.NMBSegmentationMaxMembers.Name = "RBSegmentationmaxMembers"
+        ' 
+        ' RGSegmentationAnalysisSettings
+        ' 
+        Me.RGSegmentationAnalysisSettings.Items.Add(Me.RMSegmentationAnalysisNodeSize)
+        Me.RGSegmentationAnalysisSettings.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        Me.RGSegmentationAnalysisSettings.Items.Add(Me.NMBSegmentationMaxNodes)
+        Me.RGSegmentationAnalysisSettings.Items.Add(Me.NMBSegmentationMaxMembers)
+        Me.RGSegmentationAnalysisSettings.Name = "RGSegmentationAnalysisSettings"
+        Me.RGSegmentationAnalysisSettings.Text = "General"
+        ' 
+        AddHandler Me.NMBSegmentationMaxNodes.ValueChanged, AddressOf OnSegmentationMaxValueChanged
+        AddHandler Me.NMBSegmentationMaxMembers.ValueChanged, AddressOf OnSegmentationMaxValueChanged
+    End Sub
+
+    Private Sub OnSegmentationMaxValueChanged(ByVal MySender As Object, ByVal e As EventArgs)
+        Me.UpdateData()
+    End Sub
+
+    Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
+        Dim ShowProgressBar As Boolean
+        Dim NoMessage As Boolean
+
+        Me.StatusStripMessages.Text = MyText
+
+        ShowProgressBar = MySetProgressBar
+        If ShowProgressBar Then
+            ' This tests the label text just assigned. A message gives 50, and an empty message or
+            ' a False flag gives 0. With no arguments, the message and the bar are both cleared.
+            NoMessage = (Me.StatusStripMessages.Text = "")
+            If NoMessage Then
+                Me.PNLProgress.Value = 0
+            Else
+                Me.PNLProgress.Value = 50
+            End If
+        Else
+            Me.PNLProgress.Value = 0
+        End If
+
+        ' Refresh repaints at once, so the message shows even if the caller keeps the UI thread
+        ' busy before returning.
+        Me.StatusStripMain.Refresh()
+
+    End Sub
+
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
+
+        Dim DataAvailable As Boolean
+
+        Me.LSServer.Text = "(Server)"
+        Me.LSDatabase.Text = "(Database)"
+        Me.LSCube.Text = "(Cube)"
+
+        Me.LSServer.ToolTipText = String.Empty
+        Me.LSDatabase.ToolTipText = String.Empty
+        Me.LSCube.ToolTipText = String.Empty
+
+        ' The cube icon is set only when none is present yet, so an image already set is kept.
+        DataAvailable = Me.LSCube.Image Is Nothing
+        If DataAvailable Then
+            Me.LSCube.Image = Me.ImageList.Images(34)
+        End If
+
+        ' Without a report or cube, the bracketed placeholders stay in the status bar.
+        DataAvailable = Not Me.OlapReport Is Nothing AndAlso Not Me.OlapReport.Cube Is Nothing
+
+        If DataAvailable Then
+            Me.LSServer.Text = Me.OlapReport.Cube.Server.Name
+            Me.LSDatabase.Text = Me.OlapReport.Cube.Database.Caption
+            Me.LSCube.Text = Me.OlapReport.Cube.Caption
+        End If
+    End Sub
+
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
+    End Sub
+
+
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+    End Sub
+
+    Public Sub SetCursor(ByVal MyCursor As System.Windows.Forms.Cursor) Implements IStatusBar.SetCursor
+        Me.Cursor = MyCursor
+    End Sub
+
+    Public Sub OnSegmentationControlEvents(ByVal MySender As SegmentationControl, ByVal MyProperty As SegmentationEvents, ByRef MyData As Object) Implements ISegmentationControlEvents.OnSegmentationControlEvents
+        Dim MySP As SmartPanel
+        Dim MySP2 As SmartPanel
+
+        Dim DataAvailable As Boolean
+
+        Dim MySAData As SAData
+        Dim MySASnapshot As SASnapshot
+
+
+        ' This first Select only sets the selection of the parent SmartPanel's first item.
+        ' SACancel and SAExecuteCompleted also match the second Select below, so both blocks run
+        ' for them.
+        Select Case MyProperty
+
+            Case SegmentationEvents.SAExecute
+                Me.SetPanelProgress("Executing query...")
+
+                ' The first item is selected only when the sender sits directly in a SmartPanel. A
+                ' subclass of SmartPanel fails the exact type check.
+                DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
+                If DataAvailable Then
+                    MySP = CType(MySender.Parent, SmartPanel)
+                    DataAvailable = (MySP.Items.Count > 0 And Not MySP.Items(0).Selected)
+                    If DataAvailable Then
+                        MySP.Items(0).Selected = True
+                    End If
+                End If
+
+            Case SegmentationEvents.SAExecuteCompleted, SegmentationEvents.SACancel,
+                 SegmentationEvents.SAUpdateDataCompleted, SegmentationEvents.SAClear
+
+                DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
+                If DataAvailable Then
+                    MySP2 = CType(MySender.Parent, SmartPanel)
+                    DataAvailable = (MySP2.Items.Count > 0 And MySP2.Items(0).Selected)
+                    If DataAvailable Then
+                        MySP2.Items(0).Selected = False
+                    End If
+                End If
+
+        End Select
+
+
+        Select Case MyProperty
+
+            Case SegmentationEvents.SAPrepareData
+                Me.SetPanelProgress("Preparing data...")
+
+            Case SegmentationEvents.SARunCompleted
+                Me.SetPanelProgress(String.Empty, False)
+
+                ' Results are kept only once the sender holds at least two snapshots. The current
+                ' snapshot is added to fresh data from GetSAData(False), and that data replaces
+                ' any earlier mvarSAData.
+                DataAvailable = (MySender.Snapshots.Count > 1)
+                If DataAvailable Then
+                    MySASnapshot = CType(MySender.Snapshot, SASnapshot)
+                    MySAData = CType(MySender.Analysis.GetSAData(False), SAData)
+                    MySAData.AddSnapshot(MySASnapshot)
+                    Me.mvarSAData = MySAData
+                End If
+
+            Case SegmentationEvents.SADisplayData
+                Me.SetPanelProgress("Displaying data...")
+
+            Case SegmentationEvents.SACancel
+                Me.SetPanelProgress("Cancelling query...")
+
+            Case SegmentationEvents.SARun
+                Me.SetPanelProgress("Running Segmentation Analysis...")
+
+            Case SegmentationEvents.SARemove
+                Me.SetPanelProgress("Removing Segmentation Analysis...")
+
+            Case SegmentationEvents.SAExecuteCompleted
+                Me.SetPanelProgress(String.Empty, False)
+
+            Case SegmentationEvents.SAUpdateDataCompleted
+                Me.SetPanelProgress(String.Empty, False)
+
+            Case SegmentationEvents.SAChangeSelection
+                Me.SetPanelProgress(String.Empty, False)
+
+            Case SegmentationEvents.SAUpdateData
+                Me.SetPanelProgress(String.Empty, False)
+
+            Case SegmentationEvents.EPFill
+                Me.SetPanelProgress(String.Empty, False)
+
+                DataAvailable = MyData Is Nothing
+                If Not DataAvailable Then
+                    DataAvailable = Not (MyData.GetType Is GetType(Segmentation))
+                End If
+
+            Case SegmentationEvents.EPUpdateWPButtonSelectGroups
+                Me.SetPanelProgress(String.Empty, False)
+
+                DataAvailable = MyData Is Nothing
+                If Not DataAvailable Then
+                    DataAvailable = Not (MyData.GetType Is GetType(Segmentation))
+                End If
+
+        End Select
+
+
+    End Sub
+
+    Public Sub OnRunSegmentation(ByRef MySegmentation As Segmentation) Implements ISegmentationControlEvents.OnRunSegmentation
+
+        Dim MyValue As Boolean
+
+        Dim DataAvailable As Boolean
+
+        DataAvailable = True
+        ' Comparing with True just gives the Nothing test. The run is passed on only when this
+        ' form has no Segmentation of its own and SAControl is set.
+        MyValue = (DataAvailable = Not Me.Segmentation Is Nothing)
+
+        If Not MyValue Then
+            MyValue = (DataAvailable = Not Me.SAControl Is Nothing)
+            If MyValue Then
+                ' SAControl must be a SegmentationControl here, or the cast throws
+                ' InvalidCastException.
+                CType(Me.SAControl, SegmentationControl).RunSegmentation(MySegmentation)
+            End If
+        End If
+
+    End Sub
+
+    Public Sub OnResetSegmentation(ByRef MySegmentation As Segmentation) Implements ISegmentationControlEvents.OnResetSegmentation
+
+    End Sub
+
+    Public ReadOnly Property SegmentationMeasure() As PivotMeasure Implements ISegmentationControlEvents.SegmentationMeasure
+        Get
+            ' This always returns Nothing.
+            Return Nothing
+        End Get
+    End Property
+
+End Class

@@ -1,0 +1,243 @@
+#Region " Option Statements "
+
+Option Explicit On
+Option Strict Off
+
+#End Region
+
+#Region " Imports Statements "
+
+Imports System.Data.SqlClient
+Imports System.IO.IsolatedStorage
+Imports System.ComponentModel
+Imports C1.Common
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1SuperTooltip
+Imports C1.Win.C1InputPanel
+Imports C1.Win.C1Chart
+Imports C1.Win.C1Chart3D
+Imports C1.Win.C1Report
+Imports C1.C1Report
+Imports C1.C1Excel
+Imports Cydalio.Common
+Imports Cydalio.Common.Chart
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.GUI
+Imports Cydalio.Common.Diagnostics
+Imports Cydalio.Common.Configuration
+Imports Cydalio.DBServer
+Imports Cydalio.OlapServer
+Imports Cydalio.Shapefile
+Imports Cydalio.ReportingServices
+Imports Cydalio.Solutions
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.OLAP.Utils
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.SQL
+
+#End Region
+
+Partial Public Class PowerWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents
+    Implements Cydalio.Win.OLAP.ISQLTableEvents
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements IStatusBar
+    Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+    Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Win.OLAP.IPivotGraph3DEvents
+    Implements Cydalio.Win.OLAP.IPivotGraphEvents
+    Implements ISmartPanel
+    Implements IExplorers
+    Implements Cydalio.Common.ILicense
+    Implements IExecuteDocuments
+    Implements ICurrentObjects
+    Implements Cydalio.Common.IImageList
+    Implements Cydalio.Common.ISuperToolTip
+    Implements Cydalio.Common.ILocalization
+    Implements Cydalio.Common.IColorSchema
+
+#Region " Private Member Declarations "
+
+#End Region
+
+#Region " Private Event Procedures "
+
+    Private Sub PivotTableWindow_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The flag makes every call after the first a no-op, so each tab's analytics is opened
+        ' only once.
+        If mvarIsShown Then Exit Sub
+        mvarIsShown = True
+        If Me.tbsClearView.Tabs.Count > 0 Then
+            For Each tbp As C1.Win.C1Command.C1DockingTabPage In Me.tbsClearView.Tabs
+                ' Tab pages that do not implement IBaseDocument are skipped, and only the
+                ' pages that do are cast.
+                Dim objInterface As System.Type = tbp.GetType.GetInterface(GetType(IBaseDocument).Name)
+                If objInterface IsNot Nothing AndAlso objInterface.IsInterface Then
+                    Dim objDocument As IBaseDocument = CType(tbp, IBaseDocument)
+                    OnShowAnalytics(objDocument)
+                End If
+            Next
+        End If
+    End Sub
+
+    Private Sub OnMeClosing(ByVal MySender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        Try
+            Dim blnIsMinimized As Boolean
+            blnIsMinimized = (Me.WindowState = FormWindowState.Minimized)
+            If blnIsMinimized Then
+                Me.WindowState = FormWindowState.Normal
+            End If
+            ' Restoring first forces a real state change, because setting Minimized on a
+            ' window that is already minimised does nothing. Either way the window ends up
+            ' minimised.
+            Me.WindowState = FormWindowState.Minimized
+            If Me.TaskBarWindow IsNot Nothing Then
+                Me.TaskBarWindow.ShowForm()
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub OnRibbonTabSelected(ByVal MySender As Object, ByVal e As System.EventArgs)
+        If MySender Is Nothing Then Exit Sub
+        ' Select Case True runs the first branch whose test is true. Selecting the rank-trend
+        ' tab does nothing here.
+        Select Case True
+            Case MySender Is TabRankTrend
+            Case MySender Is tabSegmentation
+                ' The menus are built only on the first selection, while the group is still
+                ' empty and no integration type is set. Later selections skip this step.
+                If String.IsNullOrEmpty(IntegrationType) AndAlso grpSegmentation.Items.Count = 0 Then
+                    Me.Cursor = Cursors.WaitCursor
+                    Call SetPanelProgress("Initialising Segementation menus...", True)
+                    Call SegmentationToolBar()
+                    ' The message and progress bar are cleared, and the cursor is reset, only
+                    ' after the menus have been built.
+                    Call SetPanelProgress(String.Empty, False)
+                    Me.Cursor = Cursors.Default
+                End If
+            Case MySender Is tabDistribution
+                If String.IsNullOrEmpty(IntegrationType) AndAlso grpDistribution.Items.Count = 0 Then
+                    Me.Cursor = Cursors.WaitCursor
+                    Call SetPanelProgress("Initialising Distribution menus...", True)
+                    Call DistributionToolBar(False)
+                    Call SetPanelProgress(String.Empty, False)
+                    Me.Cursor = Cursors.Default
+                End If
+        End Select
+    End Sub
+
+    Private Sub OnHistoryClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+        If MySender Is Nothing Then Exit Sub
+        Dim objQueryHistory As IQueryHistory = Nothing
+        ' The order of priority is the task bar window, then the rank-trend analysis, then the
+        ' data query. SetHistoryIcons uses the same order, so the buttons move the same
+        ' history whose state enabled them.
+        Select Case True
+            Case Me.TaskBarWindow IsNot Nothing
+                objQueryHistory = Me.TaskBarWindow
+            Case Me.CurrentRankTrendAnalysis IsNot Nothing
+                objQueryHistory = Me.CurrentRankTrendAnalysis
+            Case Me.CurrentDataQuery IsNot Nothing
+                objQueryHistory = Me.CurrentDataQuery
+        End Select
+        If objQueryHistory Is Nothing Then Exit Sub
+
+        Select Case True
+            Case MySender Is cmdHistoryPrevious
+                Call objQueryHistory.MovePrevious()
+            Case MySender Is cmdHistoryNext
+                Call objQueryHistory.MoveNext()
+            Case MySender Is cmdHistoryFirst
+                Call objQueryHistory.MoveFirst()
+            Case MySender Is cmdHistoryLast
+                Call objQueryHistory.MoveLast()
+            ' This is a fallback for ribbon buttons other than the four commands. Such a
+            ' button is matched by its caption. GetType() Is compares the exact type, so a
+            ' subclass of RibbonButton falls through and does nothing.
+            Case Else
+                If MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
+                    Select Case CType(MySender, C1.Win.C1Ribbon.RibbonButton).Text
+                        Case cmdHistoryPrevious.Text
+                            Call objQueryHistory.MovePrevious()
+                        Case cmdHistoryNext.Text
+                            Call objQueryHistory.MoveNext()
+                        Case cmdHistoryFirst.Text
+                            Call objQueryHistory.MoveFirst()
+                        Case cmdHistoryLast.Text
+                            Call objQueryHistory.MoveLast()
+                    End Select
+                End If
+        End Select
+    End Sub
+
+#End Region
+
+#Region " Private Subroutines "
+
+    ''' <summary>
+    ''' All four buttons are disabled first, so they stay disabled when no history source
+    ''' exists.
+    ''' </summary>
+    Private Sub SetHistoryIcons(ByVal MyCurrentDocument As IBaseDocument)
+
+        Call EnableRibbonCommand(cmdHistoryPrevious, False)
+        Call EnableRibbonCommand(cmdHistoryNext, False)
+        Call EnableRibbonCommand(cmdHistoryFirst, False)
+        Call EnableRibbonCommand(cmdHistoryLast, False)
+
+        Dim objQueryHistory As IQueryHistory = Nothing
+        Select Case True
+            Case Me.TaskBarWindow IsNot Nothing
+                objQueryHistory = Me.TaskBarWindow
+            Case Me.CurrentRankTrendAnalysis IsNot Nothing
+                objQueryHistory = Me.CurrentRankTrendAnalysis
+            Case Me.CurrentDataQuery IsNot Nothing
+                objQueryHistory = Me.CurrentDataQuery
+        End Select
+
+        If objQueryHistory IsNot Nothing Then
+            Call EnableRibbonCommand(cmdHistoryPrevious, objQueryHistory.CanMovePrevious)
+            Call EnableRibbonCommand(cmdHistoryNext, objQueryHistory.CanMoveNext)
+            Call EnableRibbonCommand(cmdHistoryFirst, objQueryHistory.CanMoveFirst)
+            Call EnableRibbonCommand(cmdHistoryLast, objQueryHistory.CanMoveLast)
+        End If
+
+    End Sub
+
+#End Region
+
+#Region " Implements IStatsBar"
+
+    Public Sub SetCursor(ByVal MyCursor As System.Windows.Forms.Cursor) Implements IStatusBar.SetCursor
+        Me.Cursor = MyCursor
+    End Sub
+
+    Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
+        Me.lblGeneralMessage.Text = MyText
+
+        If MySetProgressBar Then
+            ' The label is read back after being set, so the test sees the new text. For
+            ' example, "Loading..." gives 50 and "" gives 0. When MySetProgressBar is False,
+            ' the value is 0 whatever the text.
+            If Me.lblGeneralMessage.Text = "" Then
+                progMain.Value = 0
+            Else
+                progMain.Value = 50
+            End If
+        Else
+            progMain.Value = 0
+        End If
+        ' Refresh repaints at once, so the message and progress show even while the UI thread
+        ' stays busy with the work that follows.
+        picMain.Refresh()
+    End Sub
+
+#End Region
+
+End Class 'PowerWindow

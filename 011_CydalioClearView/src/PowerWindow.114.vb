@@ -1,0 +1,347 @@
+#Region " Imports Namespace "
+
+Imports System.ComponentModel
+
+Imports C1.C1Excel
+Imports C1.Win.C1Command
+Imports C1.Win.C1FlexGrid
+
+Imports Cydalio.BIAnalysis
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Constants
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.SQL
+Imports PowerPanels.Repositories
+
+#End Region
+
+Partial Public Class PowerWindow
+  Inherits C1.Win.C1Ribbon.C1RibbonForm
+  Implements Cydalio.Win.OLAP.IPivotTableEvents,
+             Cydalio.Win.OLAP.ISQLTableEvents,
+             Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents,
+             IStatusBar,
+             Cydalio.Win.OLAP.IRankTrendTableEvents,
+             Cydalio.Win.OLAP.IDistributionAnalysisEvents,
+             Cydalio.Win.OLAP.IDAXTableEvents,
+             Cydalio.Win.OLAP.IPivotGraph3DEvents,
+             Cydalio.Win.OLAP.IPivotGraphEvents,
+             ISmartPanel,
+             IExplorers,
+             Cydalio.Common.ILicense,
+             IExecuteDocuments,
+             ICurrentObjects,
+             Cydalio.Common.IImageList,
+             Cydalio.Common.ISuperToolTip,
+             Cydalio.Common.ILocalization,
+             Cydalio.Common.IColorSchema
+
+#Region " Public Property(s) "
+
+#Region " ColorSchema "
+
+#Region " Property - ColorSchema As ColorSchemaEnum "
+
+#Region " Main Code "
+
+  ''' <summary>
+  ''' Pushes the chosen scheme to every docked page and to every stylist or viewer that currently
+  ''' exists; panes that are still Nothing are skipped.
+  ''' </summary>
+  Public Property ColorSchema() As ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+    Get
+      Return Me._ColorSchema
+    End Get
+    Set(ByVal MyValue As ColorSchemaEnum)
+      ' Any exception ends the update silently, so panes after the failing one keep their old
+      ' scheme while the stored value is already the new one.
+      Try
+        ' Stored first so that the later reads of Me.ColorSchema for the graph stylists already
+        ' return the new value.
+        Me._ColorSchema = MyValue
+        ' Pages that do not implement IColorSchema are skipped; the match is by the interface's
+        ' full type name.
+        If Me.DockingManager1.DockingTabPages.Count > 0 Then
+          For Each tp As C1DockingTabPage In Me.DockingManager1.DockingTabPages
+            Dim IColorSchema As Type = tp.GetType.GetInterface(GetType(Cydalio.Common.IColorSchema).ToString)
+            If Not IColorSchema Is Nothing AndAlso IColorSchema.IsInterface Then
+              CType(tp, Cydalio.Common.IColorSchema).ColorSchema = MyValue
+            End If
+          Next
+        End If
+        If Not Me.FilterViewer Is Nothing Then
+          ' The filter viewer takes the scheme through a method rather than a property, and
+          ' needs an explicit Refresh to repaint.
+          Me.FilterViewer.SetColorSchema(MyValue)
+          Me.FilterViewer.Refresh()
+        End If
+
+        If Not Me.PivotGraphStylist Is Nothing Then
+          ' This stylist is only repainted; no scheme value is passed to it here.
+          Me.PivotGraphStylist.Refresh()
+        End If
+        If Not Me.cyberGraphStylist Is Nothing Then
+          Me.cyberGraphStylist.ColorSchema = Me.ColorSchema
+        End If
+        If Not Me.ConditionalViewer Is Nothing Then
+          Me.ConditionalViewer.ColorSchema = MyValue
+        End If
+        If Not Me.PivotGraph3DStylist Is Nothing Then
+          Me.PivotGraph3DStylist.ColorSchema = Me.ColorSchema
+        End If
+        If Not Me.PivotTableStylist Is Nothing Then
+          Me.PivotTableStylist.ColorSchema = MyValue
+        End If
+
+        If Not Me.SQLTableStylist Is Nothing Then
+          Me.SQLTableStylist.ColorSchema = MyValue
+        End If
+
+        If Not Me.DAXTableStylist Is Nothing Then
+          Me.DAXTableStylist.ColorSchema = MyValue
+        End If
+
+      Catch ex As Exception
+      End Try
+    End Set
+  End Property
+
+#End Region
+
+#End Region
+
+#End Region
+
+#Region " Icons/Images  "
+
+#Region " Property - ImageList32 As ImageList "
+
+  ''' <summary>
+  ''' The image lists are owned by PowerPanel; these properties only pass them on.
+  ''' </summary>
+  Public ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList32
+    Get
+      Return Me.PowerPanel.ImageList32
+    End Get
+  End Property
+
+#End Region
+
+#Region " Property - ImageList16 As ImageList "
+
+  Public ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList16
+    Get
+      Return Me.PowerPanel.ImageList16
+    End Get
+  End Property
+
+#End Region
+
+#Region " Property - ImageList24 As ImageList "
+
+  Public ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList24
+    Get
+      Return Me.PowerPanel.ImageList24
+    End Get
+  End Property
+
+#End Region
+
+#End Region
+
+#Region " Data Source  "
+
+#Region " Method - RBChangeDataSource_Click "
+
+  ''' <summary>
+  ''' Does nothing unless the form already has a data source with user credentials to offer to the
+  ''' dialog.
+  ''' </summary>
+  Private Sub RBChangeDataSource_Click(ByVal sender As System.Object,
+                                       ByVal e As System.EventArgs)
+    If Me.FormDataSource Is Nothing Then
+      Exit Sub
+    End If
+    If Me.FormDataSource.DataSource Is Nothing Then
+      Exit Sub
+    End If
+    If Me.FormDataSource.DataSource.UserCredentials Is Nothing Then
+      Exit Sub
+    End If
+    Dim ds As Cydalio.Solutions.DataSource = Nothing
+    ' The dialog is disposed on leaving the Using block, so its chosen source is copied out
+    ' first.
+    Using frm As New FormPivotChangeDataSource(CType(Me.PowerPanel, IPowerPanel), DirectCast(Me.FormDataSource.DataSource, Cydalio.Solutions.DataSource))
+      frm.ShowDialog(Me)
+      ' A new source is taken only when the dialog reports a change; cancelling leaves ds as
+      ' Nothing.
+      If frm.IsChanged Then
+        ds = frm.DataSource
+      End If
+    End Using
+    If ds Is Nothing Then
+      Exit Sub
+    End If
+    ' A source without credentials is rejected and the current one is kept.
+    If ds.UserCredentials Is Nothing Then
+      Exit Sub
+    End If
+    Me.FormDataSource.DataSource = ds
+  End Sub
+
+#End Region
+
+#End Region
+
+#Region " Documents  "
+
+#Region " Property - CurrentDocument As IBaseDocument "
+
+  ''' <summary>
+  ''' Returns Nothing when no window is active or the active window does not implement
+  ''' IBaseDocument.
+  ''' </summary>
+  Public ReadOnly Property CurrentDocument() As IBaseDocument Implements ICurrentObjects.CurrentDocument
+    Get
+      If Not Me.DockingManager1.ActiveWindow Is Nothing Then
+        Dim DocumentInterface As Type = Me.DockingManager1.ActiveWindow.GetType.GetInterface(GetType(IBaseDocument).ToString)
+        If Not DocumentInterface Is Nothing AndAlso DocumentInterface.IsInterface Then
+          Return DirectCast(Me.DockingManager1.ActiveWindow, IBaseDocument)
+        Else
+          Return Nothing
+        End If
+      End If
+      Return Nothing
+    End Get
+  End Property
+
+#End Region
+
+#Region " Property - CurrentSheet As CVReportSheet "
+
+  ''' <summary>
+  ''' Nothing when there is no current document; the panel properties below inherit this.
+  ''' </summary>
+  Public ReadOnly Property CurrentSheet() As CVReportSheet Implements ICurrentObjects.CurrentSheet
+    Get
+      Dim doc As IBaseDocument = Me.CurrentDocument
+      If doc Is Nothing Then
+        Return Nothing
+      Else
+        Return doc.ReportSheet
+      End If
+    End Get
+  End Property
+
+#End Region
+
+  Public ReadOnly Property CurrentPanelGrouper() As SmartPanelGrouper Implements ICurrentObjects.CurrentPanelGrouper
+    Get
+      Dim ss As CVReportSheet
+      ss = CurrentSheet
+      If Not ss Is Nothing Then
+        Return ss.PanelGrouper
+      Else
+        Return Nothing
+      End If
+    End Get
+  End Property
+
+  Public ReadOnly Property CurrentPanelViewer() As Win.Controls.SmartPanelViewer Implements ICurrentObjects.CurrentPanelViewer
+    Get
+      Dim ss As CVReportSheet
+      ss = CurrentSheet
+      If Not ss Is Nothing Then
+        Return ss.PanelViewer
+      Else
+        Return Nothing
+      End If
+    End Get
+  End Property
+
+  Public ReadOnly Property CurrentPanel() As SmartPanel Implements ICurrentObjects.CurrentPanel
+    Get
+      Dim ss As CVReportSheet
+      ss = CurrentSheet
+      If Not ss Is Nothing Then
+        Return ss.Panel
+      Else
+        Return Nothing
+      End If
+    End Get
+  End Property
+
+#End Region
+
+#Region " Cubes/Filters  "
+
+#Region " Property - CubeObjectsExplorer As CubeObjectsExplorer "
+
+  ''' <summary>
+  ''' Created on first access, added hidden to the explorer tabs, and returned as the same
+  ''' instance afterwards.
+  ''' </summary>
+  Public ReadOnly Property CubeObjectsExplorer() As CubeObjectsExplorer Implements IExplorers.CubeObjectsExplorer
+    Get
+      If Me.InternalCubeObjectsExplorer Is Nothing Then
+        Me.InternalCubeObjectsExplorer = New CubeObjectsExplorer(CType(Me.PowerPanel, IPowerPanel))
+        Me.InternalCubeObjectsExplorer.Name = "Cube Objects"
+        Me.InternalCubeObjectsExplorer.Text = "Cube Objects"
+        Me.DockingTabExplorers.TabPages.Add(Me.InternalCubeObjectsExplorer)
+        Me.InternalCubeObjectsExplorer.Visible = False
+      End If
+      Return Me.InternalCubeObjectsExplorer
+    End Get
+  End Property
+
+#End Region
+
+#Region " Property - FilterExplorer As FilterExplorer "
+
+  Public ReadOnly Property FilterExplorer() As FilterExplorer Implements IExplorers.FilterExplorer
+    Get
+      If Me.InternalFilterExplorer Is Nothing Then
+        Me.InternalFilterExplorer = New FilterExplorer(CType(Me.PowerPanel, IPowerPanel))
+        Me.InternalFilterExplorer.Name = "Filters"
+        Me.InternalFilterExplorer.Text = "Filters"
+        Me.DockingTabExplorers.TabPages.Add(Me.InternalFilterExplorer)
+        ' The viewer is bound only here, on first access.
+        Me.InternalFilterExplorer.Viewer = Me.FilterViewer
+        Me.InternalFilterExplorer.Visible = False
+      End If
+      Return Me.InternalFilterExplorer
+    End Get
+  End Property
+
+#End Region
+
+#Region " Property - ConditionalExplorer As ConditionalExplorer "
+
+  Public ReadOnly Property ConditionalExplorer() As ConditionalExplorer Implements IExplorers.ConditionalExplorer
+    Get
+      If Me.InternalConditionalExplorer Is Nothing Then
+        Me.InternalConditionalExplorer = New ConditionalExplorer(CType(Me.PowerPanel, IPowerPanel))
+        Me.InternalConditionalExplorer.Name = "Conditional"
+        Me.InternalConditionalExplorer.Text = "Conditional"
+        Me.DockingTabExplorers.TabPages.Add(Me.InternalConditionalExplorer)
+        ' The viewer is bound only here, on first access.
+        Me.InternalConditionalExplorer.Viewer = Me.ConditionalViewer
+        Me.InternalConditionalExplorer.Visible = False
+      End If
+      Return Me.InternalConditionalExplorer
+    End Get
+  End Property
+
+#End Region
+
+#End Region
+
+#End Region
+
+End Class

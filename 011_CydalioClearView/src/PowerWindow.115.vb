@@ -1,0 +1,109 @@
+Imports Cydalio.Win.OLAP
+Imports System.ComponentModel
+Imports Cydalio.Win.Connection
+Imports C1.Win.C1Ribbon
+Imports Lormetro.Client
+Imports Cydalio.Olap
+Imports Cydalio.Common
+Imports Cydalio.Win.Controls
+Imports PowerMiddleware
+Imports Cydalio.Repositories
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.Segmentation
+Imports System.Reflection.Assembly
+
+
+Partial Public Class PowerWindow
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents, ISQLTableEvents
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements IStatusBar
+    Implements IRankTrendTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IPivotGraph3DEvents, IPivotGraphEvents
+    Implements ISmartPanel, IExplorers, ILicense
+    Implements IExecuteDocuments, ICurrentObjects
+    Implements IImageList, ISuperToolTip
+    Implements Cydalio.Common.ILocalization
+    Implements Cydalio.Common.IColorSchema
+
+#Region " Explorer "
+
+    ''' <summary>
+    ''' Creates the segmentation explorer the first time it is read and after that hands back the
+    ''' left panel's selected panel.
+    ''' </summary>
+    Public ReadOnly Property SegmentationExplorer() As SegmentationExplorer Implements IExplorers.SegmentationExplorer
+        Get
+            ' A new explorer is added only while the left panel has no selected panel, so repeated
+            ' reads reuse the existing one.
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New SegmentationExplorer(CType(Me, IPowerPanel)))
+                ' The title is set through SelectedPanel, so this relies on Add leaving the new
+                ' explorer selected.
+                LeftPanel.SelectedPanel.Text = "Segmentation"
+            End If
+            ' Nothing is created on this path once a panel is selected.
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+    Public ReadOnly Property DistributionExplorer() As DistributionExplorer Implements IExplorers.DistributionExplorer
+        Get
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New DistributionExplorer(CType(Me, IPowerPanel)))
+                LeftPanel.SelectedPanel.Text = "Distribution"
+            End If
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The same create-once pattern is used for each explorer below.
+    ''' </summary>
+    Public ReadOnly Property Graph2DStylesExplorer() As GraphStylesExplorer
+        Get
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New GraphStylesExplorer(CType(Me, IPowerPanel)))
+                LeftPanel.SelectedPanel.Text = "Graph Styles"
+            End If
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+    Public ReadOnly Property Graph3DStylesExplorer() As Graph3DStylesExplorer
+        Get
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New Graph3DStylesExplorer(CType(Me, IPowerPanel)))
+                ' The 2D and 3D style explorers share the title "Graph Styles".
+                LeftPanel.SelectedPanel.Text = "Graph Styles"
+            End If
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+    Public ReadOnly Property RankTrendExplorer() As RankTrendExplorer
+        Get
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New RankTrendExplorer(CType(Me, IPowerPanel)))
+                LeftPanel.SelectedPanel.Text = "Rank Trend Analysis"
+            End If
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+    Public ReadOnly Property SnapshotExplorer() As SnapshotExplorer
+
+        Get
+            If LeftPanel.SelectedPanel Is Nothing Then
+                LeftPanel.Add(New SnapshotExplorer(CType(Me, IPowerPanel)))
+                LeftPanel.SelectedPanel.Text = "Snapshot"
+            End If
+            Return LeftPanel.SelectedPanel
+        End Get
+    End Property
+
+#End Region
+
+End Class

@@ -1,0 +1,240 @@
+#Region "Imports"
+Imports System.IO.Path
+Imports C1.Win.C1Command
+Imports C1.Win.C1Ribbon
+Imports C1.C1Excel
+Imports C1.Win.C1Report
+Imports C1.C1Report
+Imports Cydalio.Common
+Imports Cydalio.Common.Conversion
+Imports Cydalio.Common.Utility
+Imports Cydalio.DBServer
+Imports Cydalio.Win
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.AxisCaption
+Imports Cydalio.Win.Controls.Branding
+Imports Cydalio.Win.Controls.Common
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.Controls.Primitives
+
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Olap.Data.Segmentation
+Imports Cydalio.Olap.SSAS
+Imports Cydalio.BIAnalysis
+Imports Cydalio.Olap
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.SQL
+Imports C1.Win.C1Input
+Imports C1.Win.C1Chart
+Imports Cydalio.OLAP.Config
+Imports System.Data.OleDb
+
+#End Region
+Partial Public Class PowerWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+    Private Sub PrepareDockingTabPages()
+
+        ' Returning here happens before any layout is suspended, so both docking tabs stay as they
+        ' were.
+        If DockManager Is Nothing Then
+            Return
+        End If
+
+        ' Every panel is added between this suspend and the resume below.
+        DockingTabFill.LayoutSuspeded = True
+
+        DockingTabRight.LayoutSuspeded = True
+
+        Dim RightPanel As Boolean
+
+        ' Each panel is created only while its field is Nothing, so calling this method again adds
+        ' no second copy.
+        If mvarGraph3DStylesExplorer Is Nothing Then
+            mvarGraph3DStylesExplorer = New Graph3DStylesExplorer(Me)
+            With mvarGraph3DStylesExplorer
+                AddToolWindow(mvarGraph3DStylesExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Graph Styles"
+            End With
+        End If
+        If mvarRankTrendExplorer Is Nothing Then
+            mvarRankTrendExplorer = New RankTrendExplorer(Me)
+            With mvarRankTrendExplorer
+                AddToolWindow(mvarRankTrendExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Rank Trend Analysis"
+            End With
+        End If
+        ' Cube Objects needs BIData. It is skipped while BIData is Nothing and is created on a
+        ' later call once BIData is set.
+        If BIData IsNot Nothing AndAlso mvarCubeObjectsExplorer Is Nothing Then
+            mvarCubeObjectsExplorer = New CubeObjectsExplorer(Me)
+            With mvarCubeObjectsExplorer
+                AddToolWindow(mvarCubeObjectsExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Cube Objects"
+            End With
+        End If
+
+        If mvarSegmentationExplorer Is Nothing Then
+            mvarSegmentationExplorer = New SegmentationExplorer(Me)
+            With mvarSegmentationExplorer
+                AddToolWindow(mvarSegmentationExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Segmentation"
+            End With
+        End If
+
+        If mvarConditionalExplorer Is Nothing Then
+            mvarConditionalExplorer = New ConditionalExplorer(Me)
+            With mvarConditionalExplorer
+                AddToolWindow(mvarConditionalExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Conditional"
+            End With
+        End If
+        If mvarStyleExplorer Is Nothing Then
+            mvarStyleExplorer = New StyleExplorer(Me)
+            With mvarStyleExplorer
+                AddToolWindow(mvarStyleExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Styles"
+            End With
+        End If
+        If mvarSnapshotExplorer Is Nothing Then
+            mvarSnapshotExplorer = New SnapshotExplorer(Me)
+            With mvarSnapshotExplorer
+                AddToolWindow(mvarSnapshotExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Snapshot"
+            End With
+        End If
+        If mvarFilterExplorer Is Nothing Then
+            mvarFilterExplorer = New FilterExplorer(Me)
+            With mvarFilterExplorer
+                AddToolWindow(mvarFilterExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Filters"
+            End With
+        End If
+        If mvarDistributionExplorer Is Nothing Then
+            mvarDistributionExplorer = New DistributionExplorer(Me)
+            With mvarDistributionExplorer
+                AddToolWindow(mvarDistributionExplorer, RightPanel)
+                DockManager.Content(.DockingControl).Text = "Distribution"
+            End With
+
+        End If
+
+        DockingTabFill.LayoutSuspeded = False
+
+        DockingTabRight.LayoutSuspeded = False
+
+        ' -1 leaves both split buttons with no selection after the panels are added.
+        LeftSplitButton.SelectedIndex = -1
+
+        RightSplitButton.SelectedIndex = -1
+
+    End Sub
+
+    ''' <summary>
+    ''' Only the ribbon tabs are hidden; the docked panels are not touched.
+    ''' </summary>
+    Friend Sub HideAllDockingContents()
+
+        FiltersRibbonTab.Hide()
+        ConditionalRibbonTab.Hide()
+        DistributionRibbonTab.Visible = False
+        SegmentationRibbonTab.Visible = False
+        Graph3DStylesRibbonTab.Visible = False
+        RankTrendRibbonTab.Visible = False
+        GraphStylesRibbonTab.Visible = False
+        SnapshotRibbonTab.Visible = False
+        CubeObjectsRibbonTab.Visible = False
+
+    End Sub
+    Private Sub DockingTabFill_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim ABaseDocument As IBaseDocument
+        Dim DoCheckStartCube, IsDocument As Boolean
+
+        ABaseDocument = ActivePowerDcoument
+        ' Nothing is updated while the application is closing, so tabs switched during shutdown
+        ' leave the title and ribbon as they are.
+        If Not IsApplicationClosing Then
+            If DoDocking.FillControl IsNot Nothing Then
+                If ABaseDocument Is Nothing Then
+                    RibbonWindowText = "Clear View"
+                Else
+                    If ABaseDocument.Caption IsNot Nothing Then
+                        RibbonWindowText = "Clear View - " & ABaseDocument.Caption
+                    Else
+                        RibbonWindowText = "Clear View"
+                    End If
+                End If
+                ' The start page counts as no document even when ActivePowerDcoument returned one.
+                ' The title set above still uses that document's caption.
+                If TypeOf (DoDocking.FillControl) Is DockStartPage Then
+                    ABaseDocument = Nothing
+                    IsDocument = False
+                Else
+                    ' A document with IsDocumentChanged set is treated as not a document, so the
+                    ' ribbon shows the start state instead of being refreshed.
+                    IsDocument = Not IsDocumentChanged
+                End If
+                If ABaseDocument Is Nothing Or Not IsDocument Then
+                    ConditionalRibbonTab.Visible = True
+                    DoCheckStartCube = True
+                Else
+                    ' FillControl is known to be non-Nothing in this branch, so this yields False
+                    ' and an unchanged document gets UpdateRibbonState instead of ShowGraph.
+                    DoCheckStartCube = DoDocking.FillControl Is Nothing
+                End If
+            Else
+                ' With no fill control, IsDocument stays False, so only ShowGraph can run.
+                DoCheckStartCube = True
+            End If
+            ' ShowGraph runs only once DistributionRibbonTab exists. Otherwise a non-document
+            ' leaves the ribbon unchanged.
+            If DoCheckStartCube AndAlso DistributionRibbonTab IsNot Nothing Then
+                ShowGraph()
+            Else
+                If IsDocument Then
+                    UpdateRibbonState()
+                End If
+            End If
+        End If
+    End Sub
+    Private Sub DockingTabFill_TabPageClosing(ByVal MySender As Object, ByVal e As C1.Win.C1Command.TabPageCancelEventArgs)
+        Dim I As C1.Win.C1Command.C1DockingTabPage
+        Dim ATabPageInterface As System.Type, DoSetDockingTabProperty As Boolean
+
+        DoSetDockingTabProperty = TypeOf (e.TabPage) Is DockStartPage
+
+        If Not DoSetDockingTabProperty Then
+            ' For Dependency Document, when the Application is Clossing
+            ATabPageInterface = e.TabPage.GetType.GetInterface(Cydalio.Win.OLAP.Source.IBaseDocument.gvConstIBaseDocument)
+
+        End If
+        ' Pages that implement IBaseDocument keep their controls. Only the start page and pages
+        ' without that interface are emptied.
+        If DoSetDockingTabProperty Or ATabPageInterface Is Nothing Then
+            I = e.TabPage
+            ' Here iterate the TabPage and remove all Controls.
+
+            I.Controls.Clear()
+
+        End If
+
+    End Sub
+    Private Sub DockingTabRight_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+        Dim TabVisibleExists As Boolean, NoDocking As Boolean
+
+        ' A right tab control with pages but no selected tab gets its first tab selected. An empty
+        ' one is left alone.
+        TabVisibleExists = DockingTabRight.TabPages.Count > 0
+        If TabVisibleExists Then
+            NoDocking = DockingTabRight.SelectedTab Is Nothing
+            If NoDocking Then
+                SelectFirstTab(DockingTabRight)
+            End If
+        End If
+    End Sub
+End Class

@@ -1,0 +1,234 @@
+Imports System.Xml.Serialization
+
+Imports Cydalio.Win
+Imports Cydalio.Common
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.Controls
+
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.OLAP.Repositories
+
+Partial Public Class PowerWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements Cydalio.Win.OLAP.IPivotTableEvents
+    Implements Cydalio.Win.OLAP.ISQLTableEvents
+
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+
+    Implements IStatusBar
+
+    Implements Cydalio.Win.OLAP.IRankTrendTableEvents
+    Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents
+    Implements Cydalio.Win.OLAP.IDAXTableEvents
+    Implements Cydalio.Win.OLAP.IPivotGraph3DEvents
+    Implements Cydalio.Win.OLAP.IPivotGraphEvents
+
+    Implements ISmartPanel
+    Implements IExplorers
+    Implements Cydalio.Common.ILicense
+    Implements IExecuteDocuments
+    Implements ICurrentObjects
+    Implements Cydalio.Common.IImageList
+    Implements Cydalio.Common.ISuperToolTip
+    Implements Cydalio.Common.ILocalization
+    Implements Cydalio.Common.IColorSchema
+
+    Private Sub OnRTBVisualEffectsGradientShape(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph
+
+        ' While mvarFirstPass is set the handler does nothing, so the buttons and chart stay
+        ' as they are.
+        If Me.mvarFirstPass Then
+            Exit Sub
+        End If
+
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        MyGraph = Me.PivotGraph
+        If MyGraph Is Nothing Then
+            Exit Sub
+        End If
+
+        ' With visual effects off, neither the chart nor the buttons change, and the old check
+        ' marks stay.
+        If Not MyGraph.Chart.VisualEffectsData(0).Enabled Then
+            Exit Sub
+        End If
+
+        ' All six buttons are cleared and then re-checked below from the chart's actual light
+        ' settings. This leaves one gradient and one shape checked, whichever button was
+        ' pressed.
+        Me.RTBVisualEffectsGradientShapeFlat.Checked = False
+        Me.RTBVisualEffectsGradientShapeHighLight.Checked = False
+        Me.RTBVisualEffectsGradientShapeLowLight.Checked = False
+        Me.RTBVisualEffectsShapeOval.Checked = False
+        Me.RTBVisualEffectsShapeRectangle.Checked = False
+        Me.RTBVisualEffectsShapeNone.Checked = False
+
+        Select Case True
+            Case MySender Is Me.RTBVisualEffectsGradientShapeFlat
+                ' A value is written only when it differs, so pressing the already active
+                ' button assigns nothing.
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.Flat Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.Flat
+                End If
+            Case MySender Is Me.RTBVisualEffectsGradientShapeHighLight
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.HighLight Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.HighLight
+                End If
+            Case MySender Is Me.RTBVisualEffectsGradientShapeLowLight
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.LowLight Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.LowLight
+                End If
+            Case MySender Is Me.RTBVisualEffectsShapeOval
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Oval Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Oval
+                End If
+            Case MySender Is Me.RTBVisualEffectsShapeRectangle
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Rectangle Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Rectangle
+                End If
+            Case MySender Is Me.RTBVisualEffectsShapeNone
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.None Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.None
+                End If
+        End Select
+
+        ' A gradient or shape value outside these cases leaves that whole button set
+        ' unchecked.
+        Select Case MyGraph.Chart.VisualEffectsData(0).Light.Gradient
+            Case C1.Win.C1Chart.LightGradientEnum.Flat
+                Me.RTBVisualEffectsGradientShapeFlat.Checked = True
+            Case C1.Win.C1Chart.LightGradientEnum.HighLight
+                Me.RTBVisualEffectsGradientShapeHighLight.Checked = True
+            Case C1.Win.C1Chart.LightGradientEnum.LowLight
+                Me.RTBVisualEffectsGradientShapeLowLight.Checked = True
+        End Select
+
+        Select Case MyGraph.Chart.VisualEffectsData(0).Light.Shape
+            Case C1.Win.C1Chart.LightShapeEnum.Oval
+                Me.RTBVisualEffectsShapeOval.Checked = True
+            Case C1.Win.C1Chart.LightShapeEnum.None
+                Me.RTBVisualEffectsShapeNone.Checked = True
+            Case C1.Win.C1Chart.LightShapeEnum.Rectangle
+                Me.RTBVisualEffectsShapeRectangle.Checked = True
+        End Select
+    End Sub
+
+    Friend Sub PreparePivotGraphMenus(ByVal MyToolStripMenu As ToolStripMenuItem)
+        Dim MyCaption As String
+        Dim MyExplorer As Cydalio.Win.Controls.SmartPanel
+        Dim DockingTabPage As C1.Win.C1Command.C1DockingTabPage
+        Dim MyType As Type
+        Dim MyPowerReportBaseExplorer As Cydalio.Win.OLAP.Source.IBaseDocument
+
+        ' The group's Tag must hold a non-empty String caption. A Tag of any other type skips
+        ' the search entirely.
+        If Me.RGPivotGraphGroupNext.Tag Is Nothing Then
+            Exit Sub
+        End If
+
+        MyCaption = String.Empty
+
+        If Me.RGPivotGraphGroupNext.Tag.GetType Is GetType(String) Then
+            MyCaption = CStr(Me.RGPivotGraphGroupNext.Tag)
+
+            If String.IsNullOrEmpty(MyCaption) Then
+                Exit Sub
+            End If
+
+            MyExplorer = Nothing
+
+            If Me.DockingTabPageCol.TabPages.Count > 0 Then
+                For Each DockingTabPage In Me.DockingTabPageCol.TabPages
+                    ' Tab pages that do not implement IBaseDocument are skipped rather than
+                    ' cast, so the cast below cannot fail on them.
+                    MyType = DockingTabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
+                    If MyType IsNot Nothing AndAlso MyType.IsInterface Then
+                        MyPowerReportBaseExplorer = CType(DockingTabPage, Cydalio.Win.OLAP.Source.IBaseDocument)
+                        If MyPowerReportBaseExplorer.Contains(MyCaption) Then
+                            ' Find must return a SmartPanel or Nothing; any other type makes
+                            ' CType throw.
+                            MyExplorer = CType(MyPowerReportBaseExplorer.Find(MyCaption), Cydalio.Win.Controls.SmartPanel)
+                            ' The first tab page that yields a panel wins. A page that
+                            ' contains the caption but finds Nothing lets the search continue.
+                            If MyExplorer IsNot Nothing Then
+                                Exit For
+                            End If
+                        End If
+                    End If
+                Next
+            End If
+
+            If MyExplorer Is Nothing Then
+                Exit Sub
+            End If
+
+            If MyExplorer.Controls.Count <= 0 Then
+                Exit Sub
+            End If
+        End If
+    End Sub
+
+    Private Sub RGGraphChartArea_DialogLauncherClick(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph
+
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        MyGraph = Me.PivotGraph
+        If MyGraph Is Nothing Then
+            Exit Sub
+        End If
+
+        ' A hidden panel is shown first. In both branches the graph styles tab ends up
+        ' selected.
+        If Not Me.GraphStylesExplorer.Visible Then
+            Me.GraphStylesExplorer.Visible = True
+            Me.DockingTabExplorers.SelectedTab = Me.GraphStylesExplorer
+        Else
+            Me.DockingTabExplorers.SelectedTab = Me.GraphStylesExplorer
+        End If
+
+        ' Chart area, plot area and legend map to style tabs 0, 1 and 2. Any other sender
+        ' keeps the tab that was already selected.
+        Select Case True
+            Case MySender Is Me.RGGraphChartArea
+                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 0
+            Case MySender Is Me.RGGraphPlotArea
+                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 1
+            Case MySender Is Me.RGGraphLegend
+                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 2
+        End Select
+
+        ' The styles always initialise with the Chart selection, whichever tab was chosen.
+        Me.GraphStylesExplorer.InitialiseStyles(MyGraph, PivotGraphSelectedStyleEnum.Chart)
+    End Sub
+
+    Public ReadOnly Property PivotGraph3D() As Cydalio.Win.OLAP.PivotGraph3D
+        Get
+            Dim MySheet As Cydalio.Win.OLAP.Source.CVReportSheet
+            Dim MyPivotGraph3D As Cydalio.Win.OLAP.PivotGraph3D
+
+            ' With no current sheet the property returns Nothing, so callers must check before
+            ' use.
+            MySheet = Me.CurrentSheet
+            If MySheet Is Nothing Then
+                MyPivotGraph3D = Nothing
+            Else
+                MyPivotGraph3D = MySheet.PivotGraph3D
+            End If
+            Return MyPivotGraph3D
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Events from the 3D graph are ignored. The ByRef arguments come back unchanged.
+    ''' </summary>
+    Public Sub OnPivotGraph3DEvents(ByRef MySender As Cydalio.Win.OLAP.PivotGraph, ByVal MyProperty As Cydalio.Win.OLAP.PivotGraph3DEvents, ByRef MyData As Object) Implements Cydalio.Win.OLAP.IPivotGraph3DEvents.OnPivotGraph3DEvents
+    End Sub
+
+End Class

@@ -1,0 +1,238 @@
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.Common
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.ErrorInfo
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+
+Partial Public Class PowerWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IPivotTableEvents
+    Implements ISQLTableEvents
+    Implements ISegmentationControlEvents
+    Implements IStatusBar
+    Implements IRankTrendTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IPivotGraph3DEvents
+    Implements IPivotGraphEvents
+    Implements ISmartPanel
+    Implements IExplorers
+    Implements ILicense
+    Implements IExecuteDocuments
+    Implements ICurrentObjects
+    Implements IImageList
+    Implements ISuperToolTip
+    Implements ILocalization
+    Implements IColorSchema
+
+#Region " Menu Events "
+
+    Private Sub OnMenuNewWindowInWindow(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyControl As SmartPanel = Me.CurrentPanel
+        Dim MyReportSheet As CVReportSheet = Me.CurrentSheet
+        Dim MyReport As CVMultiReport
+
+        ' Each of these checks ends the command silently. It needs a current panel and sheet,
+        ' a report on that sheet, and at least one control in the panel.
+        If MyControl Is Nothing Then
+            Return
+        End If
+        If MyReportSheet Is Nothing Then
+            Return
+        End If
+        MyReport = MyReportSheet.MultiReport
+        If MyReport Is Nothing Then
+            Return
+        End If
+        If MyControl.Controls.Count = 0 Then
+            Return
+        End If
+        ' Only the first child control of the current panel is handed to the report as the
+        ' window's content.
+        MyReport.OnRaiseCurrentEvent(CVDocumentEvents.NewWindowInWindow, MyControl.Controls(0))
+    End Sub
+
+#End Region
+
+#Region " GetIcon "
+
+    ''' <summary>
+    ''' Resource names must match the embedded manifest names exactly. A missing name yields a
+    ''' null stream, and the Icon constructor then throws. Each call creates a new Icon.
+    ''' </summary>
+    Friend Function GetIcon(ByVal MyIndex As IconList16) As Icon
+        Dim MyReader As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
+        Dim MyStream As System.IO.Stream
+        Dim MyIcon As Icon
+
+        Select Case MyIndex
+            Case IconList16.Solutions
+                MyStream = MyReader.GetManifestResourceStream("Solutions.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Cube : MyStream = MyReader.GetManifestResourceStream("Olap.Cube.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Filter : MyStream = MyReader.GetManifestResourceStream("Olap.Filter.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Hierarchy : MyStream = MyReader.GetManifestResourceStream("Olap.HeirarchyRegular.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Segments : MyStream = MyReader.GetManifestResourceStream("Segmentation.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Comment : MyStream = MyReader.GetManifestResourceStream("PowerPanels.Comment.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.GraphDisplay : MyStream = MyReader.GetManifestResourceStream("Graphs.GraphDisplay.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            Case IconList16.Sheets : MyStream = MyReader.GetManifestResourceStream("Report.Servers.ico")
+                MyIcon = New Icon(MyStream)
+                Return MyIcon
+            ' Indexes without an embedded icon return Nothing, so callers must allow for no
+            ' icon.
+            Case Else
+                Return Nothing
+        End Select
+    End Function
+
+#End Region
+
+#Region " RunAction "
+
+    ''' <summary>
+    ''' Runs an OLAP action or opens a report-server report, depending on the runtime type of
+    ''' the value. A null value does nothing.
+    ''' </summary>
+    Private Sub RunAction(ByRef MyValue As Object)
+        Dim MyAction As Cydalio.Connectors.Olap.Action
+        Dim MyDockMultiReport As DockMultiReport
+        Dim MyGroup As ReportGroupType
+        Dim MyPanel As ReportPanelType
+        Dim MySheet As ReportSheetType
+        Dim MySheets As ReportSheetTypes
+        Dim MyDrillThrough As FormDrillThrough
+        Dim MyPivotTable As PivotTable
+        Dim MyDockMultiReport1 As DockMultiReport
+        Dim MyReport As Cydalio.ReportingServices.ObjectModel.Report
+
+        Dim MyGroup1 As ReportGroupType
+        Dim MyPanel1 As ReportPanelType
+        Dim MySheet1 As ReportSheetType
+        Dim MySheets1 As ReportSheetTypes
+
+        Dim MyType As ActionTypeEnum
+        Dim MyForm As Form
+
+        If MyValue Is Nothing Then
+            Return
+        End If
+
+        ' Only an exact Action or Report type is handled. Subclasses and any other value fall
+        ' through, and nothing is opened or reported.
+        If MyValue.GetType Is GetType(Cydalio.Connectors.Olap.Action) Then
+            MyAction = CType(MyValue, Cydalio.Connectors.Olap.Action)
+            MyType = MyAction.ActionType
+            Select Case MyType
+                Case ActionTypeEnum.URL
+                    ' The web page is wrapped in one sheet holding one group with a single
+                    ' panel, and the action itself becomes that panel's query.
+                    MySheets = New ReportSheetTypes
+                    MySheet = New ReportSheetType("Sheet 1", Me.DefaultSettings.WebSheetLayout)
+                    MyGroup = New ReportGroupType("Group 1")
+                    MyPanel = New ReportPanelType(QueryTypeEnum.WebPage, Nothing, "PowerPanel 1", QueryUsageMode.Normal)
+                    MyGroup.Panels.Add(MyPanel)
+                    MySheet.Groups.Add(MyGroup)
+                    MySheets.Add(MySheet)
+                    ' The panel keeps its default caption when the action has no caption.
+                    If Not String.IsNullOrEmpty(MyAction.Caption) Then
+                        MyPanel.Caption = MyAction.Caption
+                    End If
+                    MyPanel.Query = MyAction
+                    MyForm = Me
+                    MyDockMultiReport = New DockMultiReport(MyForm, MySheets)
+                    MyDockMultiReport.Text = "Web Action"
+                    Me.CurrentPanelViewer.Controls.Add(MyDockMultiReport)
+                    Me.CurrentPanelViewer.ActivateControl(MyDockMultiReport)
+                    IsDocumentChanged = False
+                    MyDockMultiReport.BringToFront()
+                Case ActionTypeEnum.DrillThrough
+                    ' Drill-through reads its rows through the current pivot table. Without
+                    ' one, nothing opens.
+                    MyPivotTable = Me.CurrentPivotTable
+                    If MyPivotTable Is Nothing Then
+                        Return
+                    End If
+                    MyDrillThrough = New FormDrillThrough(MyPivotTable, MyAction)
+                    ' The detail window borrows the main window's icon and is shown modeless,
+                    ' so the workbench stays usable.
+                    MyDrillThrough.Icon = Me.Icon
+                    MyDrillThrough.Show()
+            End Select
+        ElseIf MyValue.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report) Then
+            MyReport = CType(MyValue, Cydalio.ReportingServices.ObjectModel.Report)
+            ' The report gets the same one-sheet, one-group, one-panel layout as a web action,
+            ' but uses the report sheet layout.
+            MySheets1 = New ReportSheetTypes
+            MySheet1 = New ReportSheetType("Sheet 1", Me.DefaultSettings.ReportSheetLayout)
+            MyGroup1 = New ReportGroupType("Group 1")
+            MyPanel1 = New ReportPanelType(QueryTypeEnum.ReportingServices, Nothing, "PowerPanel 1", QueryUsageMode.Normal)
+            MyGroup1.Panels.Add(MyPanel1)
+            MySheet1.Groups.Add(MyGroup1)
+            MySheets1.Add(MySheet1)
+            If Not String.IsNullOrEmpty(MyReport.Name) Then
+                MyPanel1.Caption = MyReport.Name
+            End If
+            MyPanel1.Query = MyReport
+            MyForm = Me
+            MyDockMultiReport1 = New DockMultiReport(MyForm, MySheets1)
+            ' Long report names are cut for the window title. For example, a 50-character name
+            ' shows its first 35 characters followed by "...". Len returns 0 for a missing
+            ' name, so that case takes the Else branch.
+            If Len(MyReport.Name) > 35 Then
+                MyDockMultiReport1.Text = MyReport.Name.Substring(0, Math.Min(35, Len(MyReport.Name))) & "..."
+            Else
+                MyDockMultiReport1.Text = MyReport.Name
+            End If
+            Me.CurrentPanelViewer.Controls.Add(MyDockMultiReport1)
+            Me.CurrentPanelViewer.ActivateControl(MyDockMultiReport1)
+            IsDocumentChanged = False
+            MyDockMultiReport1.BringToFront()
+        End If
+    End Sub
+
+#End Region
+
+#Region " DisplayError "
+
+    Friend Sub DisplayError(ByRef MyData As Object)
+        If MyData Is Nothing Then
+            Return
+        End If
+        Try
+            ' The interface is looked up by its full name, and the cast below can still fail.
+            ' Any exception in this block is swallowed, so the user then sees no message at
+            ' all.
+            Dim MyType1 As Type = MyData.GetType.GetInterface(GetType(IErrorInfoBase).FullName)
+            Dim MyIsErrorInfoBase As Boolean = MyType1 IsNot Nothing AndAlso MyType1.IsInterface
+            Dim MyInfo As IErrorInfoBase
+            ' Data that does not implement IErrorInfoBase is ignored silently.
+            If MyIsErrorInfoBase Then
+                MyInfo = CType(MyData, IErrorInfoBase)
+                MessageBox.Show(MyInfo.ErrorMessage, "PowerPanels", MessageBoxButtons.OK,
+                                MessageBoxIcon.Error)
+                Return
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,319 @@
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1SuperTooltip
+Imports C1.Win.C1Command
+Imports Cydalio.Common
+Imports Cydalio.Win.OLAP
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Solutions
+Imports Cydalio.BIAnalysis.Segmentation
+Imports System.Environment
+Imports Cydalio.Win.OLAP.Source
+
+Imports C1.Win.C1Input
+Imports Cydalio.Win.Connection
+
+
+Partial Public Class PowerWindow
+	Inherits C1.Win.C1Ribbon.C1RibbonForm
+
+	Implements Cydalio.Win.OLAP.IPivotTableEvents, _
+				Cydalio.Win.OLAP.ISQLTableEvents, _
+				Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, _
+				IStatusBar, _
+				Cydalio.Win.OLAP.IRankTrendTableEvents, _
+				Cydalio.Win.OLAP.IDistributionAnalysisEvents, _
+				Cydalio.Win.OLAP.IDAXTableEvents, _
+				Cydalio.Win.OLAP.IPivotGraph3DEvents, _
+				Cydalio.Win.OLAP.IPivotGraphEvents, _
+				ISmartPanel, IExplorers, Cydalio.Common.ILicense, _
+				IExecuteDocuments, _
+			 	ICurrentObjects, Cydalio.Common.IImageList, Cydalio.Common.ISuperToolTip, _
+				Cydalio.Common.ILocalization, Cydalio.Common.IColorSchema
+
+
+#Region "Executes"
+
+	''' <summary>
+	''' Opens a saved solution file as a report tab and runs it. A missing file, or a missing or
+	''' non-positive report type, opens nothing.
+	''' </summary>
+	Friend Overloads Sub Execute(ByVal MySolutionFile As Cydalio.Solutions.SolutionFile) Implements IExecuteDocuments.Execute
+
+		Dim MySingleReport As DockMultiReport
+
+		If MySolutionFile Is Nothing Then Exit Sub
+
+		If MySolutionFile.ReportType Is Nothing Then
+			Exit Sub
+		End If
+
+		' Only a positive report type gets a tab; zero or below returns before anything is
+		' created.
+		If CInt(MySolutionFile.ReportType) <= 0 Then
+			Exit Sub
+		End If
+
+		MySingleReport = DockMultiReport.CreateInstance(Me, MySolutionFile)
+
+		If Not MySingleReport Is Nothing Then
+
+			' The flag is True only while the tab is added and selected, and is cleared before the
+			' report runs.
+			IsDocumentChanged = True
+
+			' Names over 35 characters become their first 35 characters plus "...", so a
+			' 40-character name shows as 38 characters.
+			If MySolutionFile.Name.Length > 35 Then
+				MySingleReport.Text = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
+			Else
+				MySingleReport.Text = MySolutionFile.Name
+			End If
+
+			Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
+			Me.DocumentsDockingTab.SelectedTab = MySingleReport
+
+			IsDocumentChanged = False
+
+			MySingleReport.Execute()
+
+		End If
+
+	End Sub
+
+	''' <summary>
+	''' Opens a blank report of the given sheet type titled "New Report". It runs at once unless
+	''' MyExecute is False.
+	''' </summary>
+	Friend Overloads Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
+
+		Dim MySingleReport As DockMultiReport
+
+		IsDocumentChanged = True
+
+		MySingleReport = New DockMultiReport(Me, MyReportSheetTypes)
+		MySingleReport.Text = "New Report"
+
+		Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
+		Me.DocumentsDockingTab.SelectedTab = MySingleReport
+
+		IsDocumentChanged = False
+
+		If MyExecute Then
+			MySingleReport.Execute()
+		End If
+
+	End Sub
+
+	Friend Overloads Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, ByVal MyFileName As String, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
+
+		Dim MySingleReport As DockMultiReport
+
+		' The flag is raised only when the report will run, but it is cleared below in either
+		' case.
+		If MyExecute Then
+			IsDocumentChanged = True
+		End If
+
+		MySingleReport = New DockMultiReport(Me, MyReportSheetTypes)
+
+		If Not String.IsNullOrEmpty(MyFileName) Then
+			If MyFileName.Length > 35 Then
+				MySingleReport.Text = MyFileName.Substring(0, Math.Min(35, MyFileName.Length)) & "..."
+			Else
+				MySingleReport.Text = MyFileName
+			End If
+		Else
+			MySingleReport.Text = "New Report"
+		End If
+
+		Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
+		Me.DocumentsDockingTab.SelectedTab = MySingleReport
+
+		IsDocumentChanged = False
+
+		If MyExecute Then
+			MySingleReport.Execute()
+		End If
+
+	End Sub
+
+	''' <summary>
+	''' Opens a repository report by writing its XML definition to the first solution's file and
+	''' reopening that file as a solution entry.
+	''' </summary>
+	Friend Overloads Sub Execute(ByVal MyReport As Global.PowerPanels.Repositories.Report) Implements IExecuteDocuments.Execute
+
+		Dim MyReportDefinition As System.Xml.XmlDocument
+		Dim MySingleReport As DockMultiReport
+
+		If MyReport Is Nothing Then
+			Exit Sub
+		End If
+
+		If String.IsNullOrEmpty(MyReport.Definition) Then
+			Exit Sub
+		End If
+
+		' Any exception in this block ends the call quietly, so a bad definition leaves no tab and
+		' no message.
+		Try
+
+			Dim MySolutionFilename As String = Me.SolutionExplorer.SolutionManager.Solutions(0).Filename
+			Dim MySolutionFile As Cydalio.Solutions.SolutionFile
+
+			If String.IsNullOrEmpty(MySolutionFilename) Then
+				Exit Sub
+			End If
+
+			MyReportDefinition = New System.Xml.XmlDocument()
+			' With no resolver, external entities and DTDs named in the stored XML are not fetched
+			' while loading.
+			MyReportDefinition.XmlResolver = Nothing
+			MyReportDefinition.LoadXml(MyReport.Definition)
+			' This overwrites the file at the first solution's filename. The lookup below relies
+			' on that same path as its key.
+			MyReportDefinition.Save(MySolutionFilename)
+
+			MySolutionFile = Me.SolutionExplorer.SolutionManager.Solutions(0).GetFromKey(MySolutionFilename)
+
+			If MySolutionFile Is Nothing Then
+				Exit Sub
+			End If
+
+			If MySolutionFile.ReportType Is Nothing Then
+				Exit Sub
+			End If
+
+			If CInt(MySolutionFile.ReportType) <= 0 Then
+				Exit Sub
+			End If
+
+			IsDocumentChanged = True
+
+			MySingleReport = New DockMultiReport(Me, CType(MySolutionFile.ReportType, Cydalio.Solutions.ReportSheetTypes))
+			MySingleReport.DocumentSource = Cydalio.Win.OLAP.Source.CVDocumentSourceEnum.Repository
+
+			' The repository name is preferred for the title, and the solution file name is used
+			' only when it is empty.
+			If Not String.IsNullOrEmpty(MyReport.Name) Then
+				If MyReport.Name.Length > 35 Then
+					MySingleReport.Text = MyReport.Name.Substring(0, Math.Min(35, MyReport.Name.Length)) & "..."
+				Else
+					MySingleReport.Text = MyReport.Name
+				End If
+			Else
+				If MySolutionFile.Name.Length > 35 Then
+					MySingleReport.Text = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
+				Else
+					MySingleReport.Text = MySolutionFile.Name
+				End If
+			End If
+
+			Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
+			Me.DocumentsDockingTab.SelectedTab = MySingleReport
+
+			IsDocumentChanged = False
+
+			MySingleReport.Execute()
+
+		Catch ex As Exception
+		End Try
+
+	End Sub
+
+
+#End Region
+
+#Region "Quick Actions Handlers"
+
+	''' <summary>
+	''' Adds a chart for the measure or measures in the sender's tag to the selected report sheet.
+	''' </summary>
+	Private Sub OnAddGraphToPanel(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+		Dim MyAdd As Boolean
+		Dim MyReportSheet As CVReportSheet
+		Dim MySource As Object
+		Dim MyPivotGraphQuery As PivotGraphQuery
+		Dim MyPivotGraph3DQuery As PivotGraph3DQuery
+
+		If MySender Is Nothing Then
+			Exit Sub
+		End If
+
+		MySource = Nothing
+		MyAdd = False
+
+		' Types must match exactly, so subclasses of these controls are ignored. Ribbon commands
+		' set MyAdd, which adds a new panel before charting. Menu items chart into the current
+		' panel.
+		If MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
+			MySource = CType(MySender, C1.Win.C1Ribbon.RibbonButton).Tag
+			MyAdd = True
+		ElseIf MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonSplitButton) Then
+			MySource = CType(MySender, C1.Win.C1Ribbon.RibbonSplitButton).Tag
+			MyAdd = True
+		ElseIf MySender.GetType() Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+			MySource = CType(MySender, System.Windows.Forms.ToolStripMenuItem).Tag
+			MyAdd = False
+		End If
+
+		If MySource Is Nothing Then
+			Exit Sub
+		End If
+
+		MyReportSheet = SelectedReportSheet()
+
+		If MyReportSheet Is Nothing Then
+			Exit Sub
+		End If
+
+		Select Case True
+
+			Case MySource.GetType() Is GetType(Cydalio.Solutions.PivotGraphQuery)
+
+				MyPivotGraphQuery = CType(MySource, PivotGraphQuery)
+
+				If MyPivotGraphQuery.Tag Is Nothing Then
+					Exit Sub
+				End If
+
+				' A single measure gets one graph. A measure collection passes MyAdd on to
+				' AddGraphs.
+				If MyPivotGraphQuery.Tag.GetType() Is GetType(Cydalio.Olap.Data.PivotMeasure) Then
+					If MyAdd Then
+						If Not MyReportSheet Is Nothing Then
+							MyReportSheet.AddPanel()
+						End If
+					End If
+					MyReportSheet.AddGraph(MyPivotGraphQuery)
+				ElseIf MyPivotGraphQuery.Tag.GetType() Is GetType(Cydalio.Olap.Data.PivotMeasures) Then
+					MyReportSheet.AddGraphs(MyPivotGraphQuery, MyAdd)
+				End If
+
+			Case MySource.GetType() Is GetType(Cydalio.Solutions.PivotGraph3DQuery)
+
+				MyPivotGraph3DQuery = CType(MySource, PivotGraph3DQuery)
+
+				If MyPivotGraph3DQuery.Tag Is Nothing Then
+					Exit Sub
+				End If
+
+				If MyPivotGraph3DQuery.Tag.GetType() Is GetType(Cydalio.Olap.Data.PivotMeasure) Then
+					If MyAdd Then
+						If Not MyReportSheet Is Nothing Then
+							MyReportSheet.AddPanel()
+						End If
+					End If
+					MyReportSheet.AddGraph(MyPivotGraph3DQuery)
+				ElseIf MyPivotGraph3DQuery.Tag.GetType() Is GetType(Cydalio.Olap.Data.PivotMeasures) Then
+					MyReportSheet.AddGraphs(MyPivotGraph3DQuery, MyAdd)
+				End If
+
+		End Select
+
+	End Sub
+
+#End Region
+
+End Class

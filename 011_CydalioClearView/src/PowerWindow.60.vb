@@ -1,0 +1,318 @@
+#If Not cVer = "1.0" Then
+#Const cCVer = "2.0"
+#End If
+Imports cfi = Cydalio.Common.FileIO
+Imports Cydalio.Common
+Imports Cydalio.Common.Parameters
+Imports Cydalio.Common.Errors
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.ClearView.Repositories
+Imports Cydalio.Common.Data
+Imports Cydalio.Common.Security
+Imports Cydalio.Common.Data.IBaseMeasureDataSource
+Imports Cydalio.Common.Data.Common
+Imports Cydalio.Win.SQL
+Imports Cydalio.DBServer
+Imports Cydalio.Win.Connection
+Imports C1.Win.C1Ribbon
+Imports Cydalio.OlapServer.Constants
+Imports Cydalio.Win.Controls.Threading
+Imports Cydalio.OlapServer
+Imports Cydalio.Win.Controls.Editors
+Imports C1.C1Excel
+Imports Cydalio.Win.Controls.Ribbon
+Imports Cydalio.ReportingServices
+Imports Cydalio.Common.Enums.Documents
+Imports Cydalio.Common.Themes
+Imports DateDiff = Cydalio.Common.Data.Common.DateDiff
+Imports Cydalio.Common.Enums.Reports
+
+Partial Public Class PowerWindow
+#Region " Windows Form Designer generated code "
+    Inherits C1RibbonForm
+    Implements IPivotTableEvents
+    Implements ISQLTableEvents
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
+    Implements IStatusBar
+    Implements IRankTrendTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IPivotGraph3DEvents
+    Implements IPivotGraphEvents
+
+    Implements ISmartPanel
+    Implements IExplorers
+    Implements ILicense
+    Implements IExecuteDocuments
+    Implements ICurrentObjects
+    Implements IImageList
+    Implements ISuperToolTip
+    Implements ILocalization
+    Implements IColorSchema
+#End Region
+
+#Region " Ribbon Menu "
+    Private RTGReportType As RibbonToggleGroup
+    Private MenuPivotDisplaySimple As RibbonToggleButton
+    Private MenuPivotDisplayPivot As RibbonToggleButton
+    Private MenuPivotDisplayTable As RibbonToggleButton
+    Private MenuPivotShowHideHeaders As RibbonCheckBox
+    Private MenuPivotShowHideRows As RibbonCheckBox
+    Private MenuPivotShowHideColumns As RibbonCheckBox
+    Private MenuAutoResizeRows As RibbonCheckBox
+    Private MenuAutoResizeColumns As RibbonCheckBox
+    Private Sub PreparePivotOptionsMenus()
+        ' This runs only once. After the first call the group already holds items, so a later call
+        ' cannot create a second set of buttons or attach OnPivotOptions twice, which would run
+        ' each toggle twice and cancel it out.
+        If Me.RibbonPivotOptions.Items.Count > 0 Then Exit Sub
+
+        '-------------------------------------------------------------------------------
+        ' OLAP Options
+        '-------------------------------------------------------------------------------
+        RTGReportType = New C1.Win.C1Ribbon.RibbonToggleGroup
+
+        '------------------------------------------------------------------------------
+        ' Pivot View Mode
+        '------------------------------------------------------------------------------
+        MenuPivotDisplaySimple = New C1.Win.C1Ribbon.RibbonToggleButton
+        MenuPivotDisplayPivot = New C1.Win.C1Ribbon.RibbonToggleButton
+        MenuPivotDisplayTable = New C1.Win.C1Ribbon.RibbonToggleButton
+        '------------------------------------------------------------------------------
+        ' Pivot Show/Hide Options
+        '------------------------------------------------------------------------------
+        MenuPivotShowHideHeaders = New C1.Win.C1Ribbon.RibbonCheckBox
+        MenuPivotShowHideRows = New C1.Win.C1Ribbon.RibbonCheckBox
+        MenuPivotShowHideColumns = New C1.Win.C1Ribbon.RibbonCheckBox
+
+        '------------------------------------------------------------------------------
+        ' Pivot Auto-Resize Options
+        '------------------------------------------------------------------------------
+        MenuAutoResizeRows = New C1.Win.C1Ribbon.RibbonCheckBox
+        MenuAutoResizeColumns = New C1.Win.C1Ribbon.RibbonCheckBox
+
+        '------------------------------------------------------------------------------
+        Me.RibbonPivotShowHideOptions.Items.Add(Me.MenuPivotShowHideHeaders)
+        Me.RibbonPivotShowHideOptions.Items.Add(Me.MenuPivotShowHideRows)
+        Me.RibbonPivotShowHideOptions.Items.Add(Me.MenuPivotShowHideColumns)
+        Me.RibbonPivotShowHideOptions.Items.Add(New RibbonSeparator)
+        Me.RibbonPivotShowHideOptions.Items.Add(Me.MenuAutoResizeRows)
+        Me.RibbonPivotShowHideOptions.Items.Add(Me.MenuAutoResizeColumns)
+        Me.RibbonPivotOptions.Items.Add(Me.MenuPivotDisplaySimple)
+        Me.RibbonPivotOptions.Items.Add(Me.MenuPivotDisplayPivot)
+        Me.RibbonPivotOptions.Items.Add(Me.MenuPivotDisplayTable)
+
+        '------------------------------------------------------------------------------
+        ' RTGReportType
+        '------------------------------------------------------------------------------
+        Me.RTGReportType.Name = "RTGReportType"
+        '------------------------------------------------------------------------------
+        ' MenuPivotDisplaySimple
+        '------------------------------------------------------------------------------
+        Me.MenuPivotDisplaySimple.Name = "RTReportTypeSimple"
+        ' Simple starts pressed as the initial display mode.
+        Me.MenuPivotDisplaySimple.Pressed = True
+        Me.MenuPivotDisplaySimple.ToolTip = My.Resources.PivotDisplaySimpleToolTip
+
+        '------------------------------------------------------------------------------
+        ' MenuPivotDisplayPivot
+        '------------------------------------------------------------------------------
+        Me.MenuPivotDisplayPivot.Name = "RTReportTypePivot"
+        Me.MenuPivotDisplayPivot.ToolTip = My.Resources.PivotDisplayPivotToolTip
+
+        '------------------------------------------------------------------------------
+        ' MenuPivotDisplayTable
+        '------------------------------------------------------------------------------
+        Me.MenuPivotDisplayTable.Name = "RTReportTypeTable"
+        Me.MenuPivotDisplayTable.ToolTip = My.Resources.PivotDisplayTableToolTip
+        ' Table mode starts disabled, so it cannot be chosen from this menu until it is enabled.
+        Me.MenuPivotDisplayTable.Enabled = False
+        '------------------------------------------------------------------------------
+        ' MenuPivotShowHideHeaders
+        '------------------------------------------------------------------------------
+        Me.MenuPivotShowHideHeaders.Name = "RTBReportShowHideHeaders"
+        Me.MenuPivotShowHideHeaders.ToolTip = My.Resources.PivotShowHideHeadersToolTip
+
+        '------------------------------------------------------------------------------
+        ' MenuPivotShowHideRows
+        '------------------------------------------------------------------------------
+        Me.MenuPivotShowHideRows.Name = "RTBReportShowHideRows"
+        Me.MenuPivotShowHideRows.ToolTip = My.Resources.PivotShowHideRowsToolTip
+        '------------------------------------------------------------------------------
+        ' MenuPivotShowHideColumns
+        '------------------------------------------------------------------------------
+        Me.MenuPivotShowHideColumns.Name = "RTBReportShowHideColumns"
+        Me.MenuPivotShowHideColumns.ToolTip = My.Resources.PivotShowHideColumnsToolTip
+
+        '------------------------------------------------------------------------------
+        ' MenuAutoResizeRows
+        '------------------------------------------------------------------------------
+        Me.MenuAutoResizeRows.Name = "MenuAutoResizeRows"
+        Me.MenuAutoResizeRows.ToolTip = My.Resources.AutoResizeRowsToolTip
+
+        '------------------------------------------------------------------------------
+        ' MenuAutoResizeColumns
+        '------------------------------------------------------------------------------
+        Me.MenuAutoResizeColumns.Name = "MenuAutoResizeColumns"
+        Me.MenuAutoResizeColumns.ToolTip = My.Resources.AutoResizeColumnsToolTip
+
+        '------------------------------------------------------------------------------
+        Me.RibbonPivotOptions.Text = My.Resources.PivotOptionsText
+        Me.MenuPivotDisplaySimple.ToolTip = My.Resources.PivotDisplaySimpleToolTip
+        Me.MenuPivotDisplayPivot.ToolTip = My.Resources.PivotDisplayPivotToolTip
+        Me.MenuPivotDisplayTable.ToolTip = My.Resources.PivotDisplayTableToolTip
+        ' Every item routes to OnPivotOptions, which tells them apart by the sender instance. A
+        ' replaced field would no longer match its handler case.
+        AddHandler Me.MenuPivotDisplaySimple.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuPivotDisplayPivot.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuPivotDisplayTable.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuPivotShowHideHeaders.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuPivotShowHideRows.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuPivotShowHideColumns.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuAutoResizeRows.Click, AddressOf Me.OnPivotOptions
+        AddHandler Me.MenuAutoResizeColumns.Click, AddressOf Me.OnPivotOptions
+
+    End Sub
+    ''' <summary>
+    ''' This opens the table options dialog for the current pivot. It exits quietly when there is no
+    ''' sender or no current pivot.
+    ''' </summary>
+    Private Sub RSBPivotOptions_Click(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyPivot As Cydalio.Win.OLAP.PivotTable
+        Dim MyFormTableOptions As Cydalio.Win.OLAP.Source.FormTableOptions
+        If MySender Is Nothing Then Exit Sub
+
+        ' The current report element must be a PivotTable or Nothing. Nothing exits quietly, but
+        ' CType on any other element type throws InvalidCastException.
+        MyPivot = CType(Me.CurrentReportElement, Cydalio.Win.OLAP.PivotTable)
+        If MyPivot Is Nothing Then Exit Sub
+
+        Dim DialogResult As Boolean = False
+        MyFormTableOptions = New Cydalio.Win.OLAP.Source.FormTableOptions(MyPivot, Me.MainWindow)
+        ' Finally disposes the dialog even when Prepare, PrepareRibbonBar or ShowChild throws.
+        ' CloseChild is reached only when ShowChild returns normally.
+        Try
+            MyFormTableOptions.Prepare()
+            MyFormTableOptions.PrepareRibbonBar(Me)
+            DialogResult = MyFormTableOptions.ShowChild()
+            MyFormTableOptions.CloseChild()
+        Finally
+            If MyFormTableOptions IsNot Nothing Then
+                MyFormTableOptions.Dispose()
+            End If
+        End Try
+    End Sub
+    Private Sub OnPivotOptions(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyPivot As Cydalio.Win.OLAP.PivotTable = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+
+        MyPivot = CType(Me.CurrentReportElement, Cydalio.Win.OLAP.PivotTable)
+        If MyPivot Is Nothing Then Exit Sub
+
+        ' Dispatch is by reference identity against the fields created in
+        ' PreparePivotOptionsMenus. The first case whose instance matches the sender wins.
+        Select Case True
+            Case MySender Is Me.MenuPivotDisplaySimple
+                MyPivot.DisplayMode = Cydalio.Olap.Data.PivotDisplayMode.Simple
+            Case MySender Is Me.MenuPivotDisplayPivot
+                MyPivot.DisplayMode = Cydalio.Olap.Data.PivotDisplayMode.Default
+            Case MySender Is Me.MenuPivotDisplayTable
+                MyPivot.DisplayMode = Cydalio.Olap.Data.PivotDisplayMode.Table
+            Case MySender Is Me.MenuPivotShowHideHeaders
+                ' Each toggle flips the pivot's own value and does not read the check box's
+                ' Checked state. The result therefore follows the pivot's current state.
+                MyPivot.HeadersVisible = Not MyPivot.HeadersVisible
+                ' Only the show/hide and auto-size toggles call
+                ' UpdateRegisteredPivotUserInterfaces. The three display-mode cases set
+                ' DisplayMode and nothing else.
+                UpdateRegisteredPivotUserInterfaces(MyPivot)
+            Case MySender Is Me.MenuPivotShowHideRows
+                MyPivot.RowsVisible = Not MyPivot.RowsVisible
+                UpdateRegisteredPivotUserInterfaces(MyPivot)
+            Case MySender Is Me.MenuPivotShowHideColumns
+                MyPivot.ColumnsVisible = Not MyPivot.ColumnsVisible
+                UpdateRegisteredPivotUserInterfaces(MyPivot)
+            Case MySender Is Me.MenuAutoResizeRows
+                MyPivot.ResizeRowsAuto = Not MyPivot.ResizeRowsAuto
+                UpdateRegisteredPivotUserInterfaces(MyPivot)
+            Case MySender Is Me.MenuAutoResizeColumns
+                MyPivot.ResizeColumnsAuto = Not MyPivot.ResizeColumnsAuto
+                UpdateRegisteredPivotUserInterfaces(MyPivot)
+        End Select
+
+    End Sub
+    ''' <summary>
+    ''' This sets the active document's report filter to the dimension named in the clicked button's
+    ''' Tag.
+    ''' </summary>
+    Private Sub OnMenuReplaceReportFilter(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyActiveDocument As IBaseDocument = Nothing
+        Dim MyRibbonButton As C1.Win.C1Ribbon.RibbonButton = Nothing, MyRibbonSplitButton As C1.Win.C1Ribbon.RibbonSplitButton = Nothing
+        Dim Match As Boolean = False
+        If MySender Is Nothing Then Exit Sub
+
+        ' Nothing means no MDI child is active, and the handler exits. A child that does not
+        ' implement IBaseDocument makes CType throw InvalidCastException.
+        MyActiveDocument = CType(Me.ActiveMdiChild, IBaseDocument)
+
+        Match = MyActiveDocument Is Nothing
+        If Match Then Exit Sub
+
+        Select Case True
+            ' This compares the exact runtime type, not inheritance. A subclass of RibbonButton or
+            ' RibbonSplitButton matches neither case, and the filter stays as it was.
+            Case MySender.GetType() Is GetType(RibbonButton)
+                MyRibbonButton = CType(MySender, RibbonButton)
+                Match = MyRibbonButton.Tag Is Nothing
+                If Match Then Exit Sub
+                ' The button's Tag carries the dimension name that becomes the report filter. A
+                ' button without a Tag leaves the filter unchanged.
+                MyActiveDocument.ReportFilterDimensionName = CType(MyRibbonButton.Tag, String)
+            Case MySender.GetType() Is GetType(RibbonSplitButton)
+                MyRibbonSplitButton = CType(MySender, RibbonSplitButton)
+                Match = MyRibbonSplitButton.Tag Is Nothing
+                If Match Then Exit Sub
+                MyActiveDocument.ReportFilterDimensionName = CType(MyRibbonSplitButton.Tag, String)
+        End Select
+
+    End Sub
+    ''' <summary>
+    ''' This removes the dimension named in the clicked button's Tag from the active document's
+    ''' filter.
+    ''' </summary>
+    Private Sub OnMenuRemoveReportFilter(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyActiveDocument As IBaseDocument = Nothing
+        Dim MyRibbonButton As C1.Win.C1Ribbon.RibbonButton = Nothing
+        Dim Match As Boolean = False
+        If MySender Is Nothing Then Exit Sub
+
+        MyActiveDocument = CType(Me.ActiveMdiChild, IBaseDocument)
+
+        Match = MyActiveDocument Is Nothing
+        If Match Then Exit Sub
+
+        ' Only a sender whose direct base class is RibbonButton gets past here. A plain
+        ' RibbonButton has a different base type, so it exits, and so does any type two or more
+        ' levels below RibbonButton.
+        Match = Not (MySender.GetType().BaseType Is GetType(RibbonButton))
+        If Match Then Exit Sub
+
+        MyRibbonButton = CType(MySender, RibbonButton)
+
+        Match = MyRibbonButton.Tag Is Nothing
+        If Match Then Exit Sub
+
+        ' The Tag names the dimension to drop from the filter. A missing Tag exits without
+        ' touching the document.
+        MyActiveDocument.RemoveFilterDimensionName(CType(MyRibbonButton.Tag, String))
+    End Sub
+
+#End Region
+
+
+End Class

@@ -1,0 +1,171 @@
+Imports Cydalio.Win.OLAP
+Imports C1.Win.C1Input
+Imports Cydalio.Win.OLAP.Source
+Imports C1.Win.C1Command
+Imports C1.Win.C1Chart
+Imports C1.Win.C1FlexGrid
+Imports C1.Win.C1Ribbon
+Imports C1.Win.C1Chart3D
+Imports Cydalio.Olap.Data
+Imports C1.Win.C1InputPanel
+Imports Cydalio.Win.Controls
+Imports Cydalio.Solutions
+Imports Cydalio.Olap.Client
+Imports Cydalio.BIAnalysis
+Imports Cydalio.BIAnalysis.Segmentation
+Imports PowerPanels.Repositories
+Imports Cydalio.Common
+
+
+Partial Public Class PowerWindow
+    Inherits C1.Win.C1Ribbon.C1RibbonForm
+    Implements IPivotTableEvents
+    Implements ISQLTableEvents
+    Implements ISegmentationControlEvents
+    Implements IStatusBar
+    Implements IRankTrendTableEvents
+    Implements IDistributionAnalysisEvents
+    Implements IDAXTableEvents
+    Implements IPivotGraph3DEvents
+    Implements IPivotGraphEvents
+    Implements ISmartPanel
+    Implements IExplorers
+    Implements ILicense
+    Implements IExecuteDocuments
+    Implements ICurrentObjects
+    Implements IImageList
+    Implements ISuperToolTip
+    Implements ILocalization
+    Implements IColorSchema
+
+    Private Sub OnSegAnalysisNodeSize(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim SA As SegmentationControl
+
+        If MySender Is Nothing Then Return
+
+        SA = Me.SegmentationControl
+        If SA Is Nothing Then
+            Return
+        End If
+
+        ' Clear all three toggles first so at most one stays pressed afterwards.
+        RTBSegAnalysisNodeSizeSmall.Pressed = False
+        RTBSegAnalysisNodeSizeMedium.Pressed = False
+        RTBSegAnalysisNodeSizeLarge.Pressed = False
+
+        Select Case True
+            Case MySender Is RTBSegAnalysisNodeSizeSmall
+                SA.SANodeSize = SANodeSizeEnum.Small
+            Case MySender Is RTBSegAnalysisNodeSizeMedium
+                SA.SANodeSize = SANodeSizeEnum.Medium
+            Case MySender Is RTBSegAnalysisNodeSizeLarge
+                SA.SANodeSize = SANodeSizeEnum.Large
+        End Select
+
+        ' Read the size back from the control rather than the sender, so the pressed toggle always
+        ' matches the control's real value, even when the sender is none of the three buttons.
+        Select Case Me.SegmentationControl.SANodeSize
+            Case SANodeSizeEnum.Small
+                RTBSegAnalysisNodeSizeSmall.Pressed = True
+            Case SANodeSizeEnum.Medium
+                RTBSegAnalysisNodeSizeMedium.Pressed = True
+            Case SANodeSizeEnum.Large
+                RTBSegAnalysisNodeSizeLarge.Pressed = True
+        End Select
+    End Sub
+
+    '
+    ' Measure: is is a bit tricky where to return the Measure from. For newer framework, we should use the
+    '          current Object to Decipher. 
+    '
+    Public ReadOnly Property Segmentation() As Cydalio.Olap.Data.Segmentation
+        Get
+            If RSBSegSelectedMeasure.Tag Is Nothing Then
+                Return Nothing
+            End If
+            ' Exact type match: a subclass of PivotMeasure in the Tag yields Nothing, as does any
+            ' other object.
+            If Not RSBSegSelectedMeasure.Tag.GetType Is GetType(Cydalio.Olap.Data.PivotMeasure) Then
+                Return Nothing
+            End If
+            Return CType(RSBSegSelectedMeasure.Tag, Cydalio.Olap.Data.PivotMeasure).Segmentation
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True when either view is present, the pivot table or the segmentation control.
+    ''' </summary>
+    Private Function IsSegmentationControl() As Boolean
+        If Not Me.PivotTable Is Nothing Then Return True
+        If Not Me.SegmentationControl Is Nothing Then Return True
+        Return False
+    End Function
+
+    Public ReadOnly Property SegmentationControl() As SegmentationControl Implements ISegmentationControlEvents.SegmentationControl
+        Get
+            ' Nothing passes through as Nothing, but an active window of another type makes CType
+            ' throw.
+            Dim ACt As CVReportSheet = CType(Me.ActiveWindow, CVReportSheet)
+            If ACt Is Nothing Then Return Nothing
+            Return ACt.SegmentationControl
+        End Get
+    End Property
+
+    Public Sub OnResetSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation) Implements ISegmentationControlEvents.OnResetSegmentation
+        If MySegmentation Is Nothing Then Return
+
+        ' Clear every panel before loading so nothing from a previous segmentation remains.
+        With Me.SegmentationExplorer
+            .SummaryPanel.Clear()
+            .ChartPanel.Clear()
+            .PivotPanel.Clear()
+            .SelectorPanel.Reset()
+
+            .SummaryPanel.LoadSegmentation(MySegmentation)
+            .ChartPanel.LoadSegmentation(MySegmentation)
+            .PivotPanel.LoadSegmentation(MySegmentation)
+        End With
+
+        ' The panels above reload whatever the measure state; the view itself resets only when
+        ' this segmentation is the one currently attached to its measure, matched by ID.
+        If Not MySegmentation.Measure Is Nothing Then
+            Dim IsDifferent As Boolean = True
+
+            If MySegmentation.Measure.HasSegmentation Then
+                If MySegmentation.Measure.Segmentation.ID = MySegmentation.ID Then
+                    IsDifferent = False
+                End If
+            End If
+
+            ' The pivot table takes precedence; the segmentation control is used only when no
+            ' pivot table is present.
+            Select Case True
+                Case Not Me.PivotTable Is Nothing
+                    If Not IsDifferent Then
+                        Me.PivotTable.PerformOperation(PivotTableOperations.ResetSegmentation, MySegmentation)
+                    End If
+                Case Not Me.SegmentationControl Is Nothing
+                    If Not IsDifferent Then
+                        Me.SegmentationControl.ResetSegmentation(MySegmentation)
+                    End If
+            End Select
+        End If
+    End Sub
+
+    Public Sub OnRunSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation) Implements ISegmentationControlEvents.OnRunSegmentation
+        ' The pivot table wins over the segmentation control; with neither present, nothing runs
+        ' and the panels are not reloaded.
+        Select Case True
+            Case Not Me.PivotTable Is Nothing
+                Me.PivotTable.PerformOperation(PivotTableOperations.RunSegmentation, MySegmentation)
+                Me.SegmentationExplorer.SummaryPanel.LoadSegmentation(MySegmentation)
+                Me.SegmentationExplorer.ChartPanel.LoadSegmentation(MySegmentation)
+                Me.SegmentationExplorer.PivotPanel.LoadSegmentation(MySegmentation)
+            Case Not Me.SegmentationControl Is Nothing
+                Me.SegmentationControl.RunSegmentation(MySegmentation)
+                Me.SegmentationExplorer.SummaryPanel.LoadSegmentation(MySegmentation)
+                Me.SegmentationExplorer.ChartPanel.LoadSegmentation(MySegmentation)
+                Me.SegmentationExplorer.PivotPanel.LoadSegmentation(MySegmentation)
+        End Select
+    End Sub
+End Class

@@ -1,0 +1,130 @@
+Option Strict On
+Option Explicit On
+
+Imports PowerPanels.Repositories
+
+Imports C1.Win.C1Command
+Imports Cydalio.Common.Constants
+
+Partial Public Class RepositorySource
+    Inherits TreeView
+
+    Public Sub New(ByRef MyCaller As IPowerPanel)
+        mvarCaller = MyCaller
+        ShowNodeToolTips = True
+        BorderStyle = BorderStyle.None
+        Me.AllowDrop = False
+        Font = New Font("Trebuchet MS", 8, FontStyle.Regular, GraphicsUnit.Point)
+        ' Index into ViewRibbon.ImageList, which InitialiseControlState assigns below, so it must
+        ' stay valid for that list.
+        ImageIndex = 18
+        Me.LabelEdit = False
+        ' Runs last so the font, image and border settings above are in place before any nodes are
+        ' added.
+        InitialiseControlState()
+    End Sub
+
+    Public ReadOnly Property Caller() As IPowerPanel
+        Get
+            Return mvarCaller
+        End Get
+    End Property
+
+    Private Sub InitialiseControlState()
+        ' ImageIndex 18 and Images(7) both index into this shared list, so it must hold at least
+        ' 19 images.
+        Me.ImageList = ViewRibbon.ImageList
+        ' Starts from an empty tree so each repository appears only once per initialisation.
+        Me.Nodes.Clear()
+
+        PopupMenu = New ContextMenuStrip
+        PopupMenu.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
+
+        Me.MenuItem1 = New ToolStripMenuItem
+        Me.mnuNew = New ToolStripMenuItem
+        Me.mnuSettings = New ToolStripMenuItem
+
+        PopupMenu.Items.Add(Me.MenuItem1)
+        PopupMenu.Items.Add(Me.mnuNew)
+        PopupMenu.Items.Add(Me.mnuSettings)
+
+        Me.mnuRename = New ToolStripMenuItem
+        Me.MenuItem5 = New ToolStripMenuItem
+
+        Me.mnuShare = New ToolStripMenuItem
+        Me.mnuDisconnect = New ToolStripMenuItem
+        Me.mnuConnect = New ToolStripMenuItem
+        Me.mnuExecute = New ToolStripMenuItem
+
+        Me.mnuNewReportGroup = New ToolStripMenuItem
+        Me.mnuRenameReportGroup = New ToolStripMenuItem
+
+        Me.mnuUnRegister = New ToolStripMenuItem
+        Me.MenuItem2 = New ToolStripMenuItem
+
+        Me.MenuItem8 = New ToolStripMenuItem
+        Me.MenuItem9 = New ToolStripMenuItem
+        Me.mnuDelete = New ToolStripMenuItem
+        Me.mnuCopy = New ToolStripMenuItem
+        Me.MenuItem12 = New ToolStripMenuItem
+
+        Me.mnuNew.Text = "Register New PowerPanels Repository..."
+        Me.mnuUnRegister.Text = "UnRegister PowerPanels Repository"
+        Me.mnuConnect.Text = "Connect"
+        Me.mnuDisconnect.Text = "Disconnect"
+        Me.mnuNewReportGroup.Text = "New report group..."
+        Me.mnuRename.Text = "Refresh"
+        Me.mnuExecute.Text = "Execute"
+        Me.mnuRenameReportGroup.Text = "Rename"
+        Me.MenuItem1.Text = "Delete"
+        Me.MenuItem1.Image = ViewRibbon.ImageList.Images(7)
+        Me.mnuSettings.Text = "Settings..."
+        Me.MenuItem5.Text = "Share with..."
+
+        ' With no registered repositories the menu is still built and the tree stays empty.
+        Dim hasRepositories As Boolean = ViewRibbon.RepositoryManager.Repositories.Count > 0
+        If Not hasRepositories Then
+            Return
+        End If
+
+        ' Nodes follow the order of the manager's collection.
+        For Each repository As PowerPanelsRepository In ViewRibbon.RepositoryManager.Repositories
+            AddServer(repository)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Colours change only when this is called; schemas not listed keep the current colours.
+    ''' </summary>
+    Friend Sub AdjustColorSchema()
+        Select Case ViewRibbon.ColorSchema
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Blue
+                Me.BackColor = ColorLib.ViewBlueBackColor
+                Me.ForeColor = ColorLib.ViewBlueForeColor
+
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Black
+                Me.ForeColor = ColorLib.ViewBlackForeColor
+                Me.BackColor = ColorLib.ViewBlackBackColor
+
+            ' Silver and ClearView share this fixed mid grey (128, 128, 128) rather than a
+            ' ColorLib value.
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Silver
+                Me.BackColor = Color.FromArgb(128, 128, 128)
+                Me.ForeColor = ColorLib.ViewSilverForeColor
+
+            Case Cydalio.Common.Constants.ColorSchemaEnum.VS2008
+                Me.ForeColor = ColorLib.ViewBlueForeColor
+                Me.BackColor = ColorLib.ViewWhiteBackColor
+
+            Case Cydalio.Common.Constants.ColorSchemaEnum.VS2010
+                Me.ForeColor = ColorLib.ViewBlackForeColor
+                Me.BackColor = ColorLib.ViewVS2010BackColor
+
+            Case Cydalio.Common.Constants.ColorSchemaEnum.ClearView
+                Me.BackColor = Color.FromArgb(128, 128, 128)
+                Me.ForeColor = ColorLib.ViewSilverForeColor
+
+        End Select
+    End Sub
+
+End Class

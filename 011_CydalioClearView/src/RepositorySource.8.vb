@@ -1,0 +1,137 @@
+Option Explicit On
+
+Imports System.Resources
+Imports System.Windows.Forms
+Imports System.Drawing
+Imports System.Drawing.Printing
+Imports System.Runtime.InteropServices
+Imports C1.C1Excel
+Imports C1.Win.C1Command
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+Imports PowerPanels.Repositories
+
+Partial Public Class RepositorySource
+    Inherits TreeView
+
+#Region "(Context) Menus"
+
+#Region "Repository Node"
+#End Region
+
+#Region "ReportGroup Node"
+#End Region
+
+#End Region
+
+#Region "Main (public) Procedures and Functions"
+
+#Region "Report Group Procedures and Functions"
+
+#Region "Report Group Procedures"
+
+    Friend Sub AddReportGroup(ByVal MyReportGroup As ReportGroup)
+        Dim Matched As Boolean
+        Dim MyNode As TreeNode
+        Dim MyClearViewReportGroup As ReportGroup
+        Dim MyNewNode As TreeNode
+        If MyReportGroup Is Nothing Then
+            Exit Sub
+        End If
+        ' A group without a parent is never added here.
+        If MyReportGroup.ParentReportGroup Is Nothing Then
+            Exit Sub
+        End If
+        ' Must be reset before each search, because FindParentNode returns at once while this
+        ' still holds a node.
+        mvarFindNode = Nothing
+        FindParentNode(MyReportGroup, Me.Nodes)
+        If Not mvarFindNode Is Nothing AndAlso Not mvarFindNode.Tag Is Nothing Then
+            Matched = False
+            If mvarFindNode.Nodes.Count > 0 Then
+                For Each MyNode In mvarFindNode.Nodes
+                    If Not MyNode.Tag Is Nothing AndAlso MyNode.Tag.GetType Is GetType(ReportGroup) Then  'A report group node in my current node
+                        MyClearViewReportGroup = CType(MyNode.Tag, ReportGroup)
+                        ' Duplicates are detected case-insensitively, so "Sales" is not added
+                        ' beside "SALES".
+                        If MyReportGroup.Name.ToUpper.Equals(MyClearViewReportGroup.Name.ToUpper) Then  'Check whether the report group has been inserted earlier
+                            Matched = True
+                        End If
+                    End If
+                Next
+            End If
+            If Not Matched Then
+                MyNewNode = New TreeNode(MyReportGroup.Name)
+                MyNewNode.ImageIndex = 9
+                MyNewNode.SelectedImageIndex = 10
+                MyNewNode.Tag = MyReportGroup
+                ' Placeholder child so the node shows an expand glyph; FindParentNode treats a
+                ' node whose only child has this text as not yet loaded.
+                MyNewNode.Nodes.Add(New TreeNode("_node_Dummy_"))
+                mvarFindNode.Nodes.Add(MyNewNode)
+            End If
+        End If
+    End Sub
+
+    Private Sub FindParentNode(ByVal MySource As ReportGroup, Optional ByVal MyNodes As TreeNodeCollection = Nothing)
+        If MySource Is Nothing Then
+            Exit Sub
+        End If
+        'If we found a node, then just leave keeping the reference
+        If Not mvarFindNode Is Nothing Then
+            Exit Sub
+        End If
+        If MyNodes Is Nothing Then
+            MyNodes = Me.Nodes
+        End If
+        Dim mvarNode As TreeNode
+        Dim mvarNodeName As String
+        For Each mvarNode In MyNodes
+            If Not mvarNode.Tag Is Nothing Then
+                ' Repository nodes are expanded before their children are searched.
+                If mvarNode.Tag.GetType Is GetType(PowerPanelsRepository) Then
+                    If Not mvarNode.IsExpanded Then
+                        mvarNode.Expand()
+                    End If
+                ElseIf mvarNode.Tag.GetType Is GetType(ReportGroup) Then
+                    mvarNodeName = CType(mvarNode.Tag, ReportGroup).Name
+                    ' The parent is matched by name only, case-insensitively; the first match
+                    ' in depth-first order wins.
+                    If MySource.ParentReportGroup.Name.ToUpper.Equals(mvarNodeName.ToUpper) Then
+                        If Not mvarNode.IsExpanded Then
+                            'Child nodes not yet initialised for the report group
+                            If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
+                                mvarNode.Nodes.Clear()
+                                LoadReportGroups(mvarNode)
+                            End If
+                            mvarNode.Expand()
+                        End If
+                        mvarFindNode = mvarNode
+                        Exit Sub
+                    ElseIf MySource.Name.ToUpper.StartsWith(mvarNodeName.ToUpper) Then
+                        If Not mvarNode.IsExpanded Then
+                            If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
+                                mvarNode.Nodes.Clear()
+                                LoadReportGroups(mvarNode)
+                            End If
+                            mvarNode.Expand()
+                        End If
+                    End If
+                End If
+                ' Recurse only while nothing has been found, so the search stops at the first
+                ' match.
+                If mvarNode.Nodes.Count > 0 AndAlso mvarFindNode Is Nothing Then
+                    FindParentNode(MySource, mvarNode.Nodes)
+                End If
+            End If
+        Next
+    End Sub
+
+#End Region
+
+#End Region
+
+#End Region
+
+End Class

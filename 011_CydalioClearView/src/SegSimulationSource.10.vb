@@ -1,0 +1,4 @@
+Partial Class SegSimulationSource
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,74 @@
+Imports Cydalio.Common
+Imports Cydalio.Common.Utility
+Imports Cydalio.Common.Data
+Imports Cydalio.Common.Analysis
+Imports Cydalio.Olap.Data
+
+
+Partial Public Class SegSimulationSource
+    Inherits System.Windows.Forms.UserControl
+
+    Friend Sub SetLocalization()
+        Try
+            Me.GBSegmentation.Text = My.Resources.Segmentation
+            ' The shares in parentheses are literal text, not read from the segmentation or the
+            ' resources. They stay the same in every language and must be edited here if the
+            ' default split changes.
+            Me.RBSegDefault.Text = My.Resources.SegDefault & " (A=30,B=50,C=20)"
+            Me.RBSegMembers.Text = My.Resources.Members
+            Me.RBSegContribution.Text = My.Resources.Contribution
+            Me.GBSimulationType.Text = My.Resources.SimulationType
+            Me.GBContribution.Text = My.Resources.Contribution
+            Me.GBMembers.Text = My.Resources.Members
+            Me.GHSettings.Text = My.Resources.Settings
+            Me.LabelSum.Text = My.Resources.Total
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Stores the chosen simulation and split on the current segmentation, then asks the host form
+    ''' to rerun it. The order matters because the rerun receives this same object and must see the
+    ''' new choices.
+    ''' </summary>
+    Private Sub OnButtonApply(ByVal MySender As System.Object, ByVal e As EventArgs)
+        Dim param As System.Windows.Forms.Form
+        Dim MyInterfaceList As System.Type
+
+        ' Without a current segmentation there is nothing to store or rerun, so the click changes
+        ' nothing.
+        If Me.m_Segmentation Is Nothing Then
+            Exit Sub
+        End If
+
+        m_Segmentation.SetSimulation(CType(Simuation, Cydalio.Common.Analysis.SegementationSimulation))
+        ' Resetting to Default first means that if no radio button is checked, the segmentation
+        ' still gets the default split rather than keeping its previous one.
+        Me.m_Segmentation.Operation = SegmentationEnum.[Default]
+
+        ' Select Case True runs only the first branch whose button is checked, so the earlier
+        ' option wins if more than one is checked.
+        Select Case True
+            Case Me.RBSegDefault.Checked
+                Me.m_Segmentation.Operation = SegmentationEnum.[Default]
+            Case Me.RBSegMembers.Checked
+                Me.m_Segmentation.Operation = SegmentationEnum.Members
+            Case Me.RBSegContribution.Checked
+                Me.m_Segmentation.Operation = SegmentationEnum.Contribution
+        End Select
+
+        ' FindForm returns Nothing when the control is not yet placed on a form. In that case the
+        ' settings are stored but no rerun is requested.
+        param = Me.FindForm
+        If param IsNot Nothing Then
+            ' The interface is looked up by its full type name on the host form. A host that does
+            ' not implement it gets the stored settings but no rerun call.
+            MyInterfaceList = param.GetType.GetInterface(GetType(Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents).ToString)
+            If MyInterfaceList IsNot Nothing AndAlso MyInterfaceList.IsInterface Then
+                CType(param, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents).OnRunSegmentation(Me.m_Segmentation)
+            End If
+        End If
+
+    End Sub
+
+End Class

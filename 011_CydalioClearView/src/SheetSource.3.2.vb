@@ -1,0 +1,278 @@
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.Controls.CSharp
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.OlapServer
+Imports Cydalio.Win.Controls.Editors
+Imports C1.C1Report
+''' <summary>
+''' Report sheet whose PanelContainer holds only SmartPanelViewer groups; each group holds
+''' SmartPanel panels.
+''' </summary>
+Public Class SheetSource
+    Inherits CVReportSheet
+
+    Protected Overrides Sub OnRaiseCurrentEvent(ByVal MyProperty As Win.OLAP.Source.CVDocumentEvents, ByVal MyData As Object)
+        Dim ParentForm As System.Windows.Forms.Form
+        Dim InterfaceType As System.Type
+
+        ' Recorded before the host form is checked, so the current event is kept even without a
+        ' status bar.
+        mvarCurrentEvent = MyProperty
+
+        ParentForm = Me.ParentForm
+
+        If ParentForm IsNot Nothing Then
+            ' The status bar is only touched when the host form implements IStatusBar; other hosts
+            ' get no progress display.
+            InterfaceType = ParentForm.GetType().GetInterface(GetType(IStatusBar).ToString())
+
+            If InterfaceType IsNot Nothing Then
+                If InterfaceType.IsInterface Then
+
+                    Select Case MyProperty
+                        Case CVDocumentEvents.Connecting
+                            CType(ParentForm, IStatusBar).SetPanelProgress("Connecting...", True)
+
+                        Case CVDocumentEvents.Connected
+                            CType(ParentForm, IStatusBar).SetPanelProgress("Ready", False)
+
+                        Case CVDocumentEvents.Initializing
+                            CType(ParentForm, IStatusBar).SetPanelProgress("Initializing document...", True)
+
+                        Case CVDocumentEvents.Ready
+                            CType(ParentForm, IStatusBar).SetPanelProgress("Ready", False)
+
+                        Case CVDocumentEvents.Executing
+                            CType(ParentForm, IStatusBar).SetPanelProgress("Executing...", True)
+
+                        Case CVDocumentEvents.DoneExecuting
+                            ' The ribbon is refreshed before the progress panel is cleared.
+                            CType(ParentForm, IStatusBar).UpdateRibbon()
+                            CType(ParentForm, IStatusBar).ClearPanelProgress()
+
+                    End Select
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub InitialiseRibbon()
+        Dim ParentForm As System.Windows.Forms.Form
+        Dim InterfaceType As System.Type
+
+        ParentForm = Me.ParentForm
+
+        If ParentForm IsNot Nothing Then
+            InterfaceType = ParentForm.GetType().GetInterface(GetType(IStatusBar).ToString())
+
+            If InterfaceType IsNot Nothing Then
+                If InterfaceType.IsInterface Then
+                    CType(ParentForm, IStatusBar).UpdateRibbon()
+                End If
+            End If
+        End If
+
+    End Sub
+
+    Private Function GetUniquePanelName() As String
+        Dim MyName As String
+        Dim Index As Integer
+        Dim ValidName As Boolean
+
+        MyName = "PowerPanel"
+
+        ' Tries "PowerPanel  1", "PowerPanel  2", and so on, with two spaces, and returns the
+        ' first name no panel in any group uses. If "powerpanel  1" exists, the result is
+        ' "PowerPanel  2".
+        For Index = 1 To Integer.MaxValue
+            MyName = "PowerPanel" & "  " & Index.ToString()
+
+            ValidName = True
+            If PanelContainer.Controls IsNot Nothing AndAlso PanelContainer.Controls.Count > 0 Then
+
+                ' Every control in PanelContainer is cast to SmartPanelViewer; any other control
+                ' type there throws.
+                For Each Ctrl As SmartPanelViewer In PanelContainer.Controls
+                    If Ctrl.Panels IsNot Nothing AndAlso Ctrl.Panels.Count > 0 Then
+                        For Each SelPanel As SmartPanel In Ctrl.Panels
+                            ' Case-insensitive, so names differing only in case count as taken.
+                            If SelPanel.Text.ToUpper().Equals(MyName.ToUpper()) Then
+                                ValidName = False
+                                Exit For
+                            End If
+                        Next
+                    End If
+
+                    If Not ValidName Then
+                        Exit For
+                    End If
+                Next
+            End If
+
+            If ValidName Then
+                Exit For
+            End If
+        Next
+
+        Return MyName
+    End Function
+
+    Public Overrides Sub AddGroup()
+        Dim MyViewer As SmartPanelViewer
+
+        MyViewer = New SmartPanelViewer()
+        MyViewer.Text = SmartPanelViewer.GetDefaultCaption(False, True)
+        MyViewer.OwnerDocument = Me.OwnerDocument
+
+        PanelContainer.Controls.Add(MyViewer)
+        ' A new group always starts with one panel.
+        Me.AddPanel(MyViewer)
+    End Sub
+
+    Public Overrides Sub AddPanel(ByVal MyIndex As Integer, ByVal MyViewer As SmartPanelViewer)
+        Dim ColumnCounter As Integer
+
+        If MyViewer Is Nothing Then
+            MyViewer = CType(Me.ActiveViewer, SmartPanelViewer)
+        End If
+
+        If MyViewer Is Nothing Then
+            Return
+        End If
+
+        If MyViewer.Panels.Count > 0 Then
+            For ColumnCounter = 0 To MyViewer.Panels.Count - 1
+            Next
+        End If
+
+        Select Case MyIndex
+            Case 0, 1
+            Case Else
+        End Select
+    End Sub
+
+    Public Overrides Sub AddPanel(ByVal MyViewer As SmartPanelViewer)
+        Dim HeaderControl As CPHeader
+        Dim NewPanel As SmartPanel
+
+        ' Nothing means the active group; with no active group nothing is added.
+        If MyViewer Is Nothing Then
+            MyViewer = CType(Me.ActiveViewer, SmartPanelViewer)
+        End If
+
+        If MyViewer Is Nothing Then
+            Exit Sub
+        End If
+
+        NewPanel = New SmartPanel(MyViewer)
+        NewPanel.OwnerDocument = Me.OwnerDocument
+
+        HeaderControl = New CPHeader()
+        HeaderControl.ButtonCount = 3
+        ' The name is chosen before the panel joins the viewer, so the new panel never collides
+        ' with itself.
+        HeaderControl.Caption = GetUniquePanelName()
+        ' The uniqueness check reads SmartPanel.Text, so it must match the header caption.
+        NewPanel.Text = HeaderControl.Caption
+        NewPanel.CloseButtonVisible = True
+        NewPanel.Headers.Add(HeaderControl)
+
+        AddHandler NewPanel.DragDrop, AddressOf OnSmartPanelDragDrop
+        AddHandler NewPanel.DragOver, AddressOf OnSmartPanelDragOver
+        AddHandler NewPanel.HeaderClicked, AddressOf OnSmartPanelHeaderClick
+        AddHandler NewPanel.BusyClicked, AddressOf OnSmartPanelBusyClick
+        AddHandler NewPanel.ErrorClicked, AddressOf OnSmartPanelErrorClick
+        AddHandler NewPanel.Changed, AddressOf OnSmartPanelChanged
+
+        NewPanel.CloseButtonVisible = True
+
+        MyViewer.Panels.Add(NewPanel)
+
+        If MyViewer.Panels IsNot Nothing Then
+            ' A single panel needs no arranging.
+            If MyViewer.Panels.Count > 1 Then
+                MyViewer.ArrangePanels()
+            End If
+        End If
+
+        ' Raised by hand so listeners see the new panel as the changed one.
+        OnSmartPanelChanged(NewPanel, EventArgs.Empty)
+    End Sub
+
+    Public Overrides Sub RemoveGroup(ByVal MyViewer As Win.Controls.SmartPanelViewer, Optional ByVal MyFire As Boolean = True)
+        Dim ErrorMsg As String
+
+        If MyViewer Is Nothing Then
+            MyViewer = CType(Me.ActiveViewer, SmartPanelViewer)
+        End If
+
+        If MyViewer Is Nothing Then
+            Exit Sub
+        End If
+
+        ' The last remaining group is never removed.
+        If PanelContainer.Controls.Count = 1 Then
+            Exit Sub
+        End If
+
+        ' With MyFire False the group is deleted without asking.
+        If MyFire Then
+            ErrorMsg = "The selected Panelgroup will be deleted permanently." & vbCrLf
+            ErrorMsg = ErrorMsg & "The Panelgroup has " & MyViewer.Panels.Count.ToString & " panel(s) inside." & vbCrLf
+            ErrorMsg = ErrorMsg & "Are you sure ?"
+
+            ' No is the default button, so pressing Enter keeps the group.
+            If MessageBox.Show(ErrorMsg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
+                Exit Sub
+            End If
+        End If
+
+        If MyViewer.Panels.Count > 0 Then
+            For Each CtrlElt As SmartPanel In MyViewer.Panels
+
+                If CtrlElt.Controls.Count > 0 Then
+                    ' Matches only when the first child's direct base type is PivotTable;
+                    ' PivotTable itself or deeper subclasses are skipped.
+                    If CtrlElt.Controls(0).GetType.BaseType Is GetType(PivotTable) Then
+                        Dim MyPivotTable As PivotTable
+                        Dim SheetGraph As SmartPanel
+
+                        MyPivotTable = CType(CtrlElt.Controls(0), PivotTable)
+
+                        ' Linked chart sheets are found through the owner document, so without one
+                        ' they are left open.
+                        If mvarOwnerDocument Is Nothing Then
+                            Continue For
+                        End If
+
+                        If MyPivotTable.GraphSheet.Count > 0 Then
+                            For Each MyGraph As PivotGraph In MyPivotTable.GraphSheet
+                                ' Chart sheets are looked up by the graph's name; names with no
+                                ' matching sheet are skipped.
+                                SheetGraph = CType(mvarOwnerDocument.Item(MyGraph.Name), SmartPanel)
+                                If SheetGraph IsNot Nothing Then
+                                    SheetGraph.Dispose()
+                                End If
+                            Next
+                        End If
+                    End If
+                End If
+
+            Next
+        End If
+
+        PanelContainer.Controls.Remove(MyViewer)
+
+        ' The control now active in the container becomes the current group, and its first panel
+        ' is reported as changed.
+        MyViewer = CType(PanelContainer.ActiveControl, SmartPanelViewer)
+
+        If MyViewer IsNot Nothing Then
+            If MyViewer.Panels.Count > 0 Then
+                OnSmartPanelChanged(MyViewer.Panels(0), EventArgs.Empty)
+            End If
+        End If
+    End Sub
+
+End Class

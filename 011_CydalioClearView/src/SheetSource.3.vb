@@ -1,0 +1,229 @@
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP.Source
+
+Partial Public Class SheetSource
+    Inherits CVReportSheet
+
+
+    ''' <summary>
+    ''' Only CVOLAPResults is acted on. Each form that implements ISmartPanel is told which panel
+    ''' changed, and other event kinds are ignored.
+    ''' </summary>
+    Private Sub OnSmartPanelEventHandler(ByRef MySender As SmartPanel, ByVal MyProperty As CVSmartPanelEvents, ByVal MyData As Object)
+
+        Select Case MyProperty
+            Case CVSmartPanelEvents.CVOLAPResults
+                Dim myForm As Form
+                Dim myFormCollection As FormCollection = Me.SmartPanelsLink.FormCollection
+                Dim myInterface As Type
+                Dim myIsValid As Boolean
+
+                If myFormCollection Is Nothing Then
+                    myIsValid = (Not MySender.ParentForm Is Nothing)
+                Else
+                    myIsValid = (myFormCollection.Count > 0)
+                End If
+
+                ' This branch runs only when a form collection exists and holds forms. Otherwise,
+                ' whether the collection is missing or empty, the else branch notifies this
+                ' sheet's own parent form rather than the sender's.
+                If myIsValid AndAlso Not myFormCollection Is Nothing Then
+                    With myFormCollection
+                        For Each myForm In myFormCollection
+
+                            ' The interface is looked up by its full name at run time, so forms
+                            ' that do not implement ISmartPanel are skipped instead of failing the
+                            ' cast below.
+                            myInterface = myForm.GetType.GetInterface(GetType(ISmartPanel).FullName)
+
+                            If myInterface Is Nothing OrElse Not myInterface.IsInterface Then
+                                myIsValid = False
+                            Else
+                                myIsValid = True
+                            End If
+
+                            If Not myIsValid Then Continue For
+
+                            CType(myForm, ISmartPanel).OnPanelchanged(MySender)
+
+                        Next
+                    End With
+                Else
+                    myForm = MyClass.ParentForm
+
+                    If myForm Is Nothing Then Exit Sub
+
+                    myInterface = myForm.GetType.GetInterface(GetType(ISmartPanel).FullName)
+
+                    If myInterface Is Nothing OrElse Not myInterface.IsInterface Then
+                        myIsValid = False
+                    Else
+                        myIsValid = True
+                    End If
+
+                    If myIsValid Then CType(myForm, ISmartPanel).OnPanelchanged(MySender)
+
+                End If
+
+        End Select
+
+    End Sub
+    Protected Overrides Sub OnSegmentationControlEventChanged(ByVal MySender As Cydalio.BIAnalysis.Segmentation.SegmentationControl, ByVal MyProperty As Cydalio.BIAnalysis.Segmentation.SegmentationEvents, ByRef MyData As Object)
+    End Sub
+    ''' <summary>
+    ''' A missing or empty viewer collection makes the whole refresh a no-op. Each viewer then
+    ''' guards its own panel collection the same way.
+    ''' </summary>
+    Public Overrides Sub RefreshAll()
+        If SmartPanelViewerCollection Is Nothing Then Exit Sub
+        If SmartPanelViewerCollection.Count <= 0 Then Exit Sub
+
+        Dim mySmartPanelViewer As SmartPanelViewer
+        For Each mySmartPanelViewer In SmartPanelViewerCollection
+            RefreshAll(mySmartPanelViewer)
+        Next
+    End Sub
+    Public Overloads Overrides Sub RefreshAll(ByRef mySmartPanelViewer As SmartPanelViewer)
+        If mySmartPanelViewer Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanelCollection Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanelCollection.Count <= 0 Then Exit Sub
+
+        Dim mySmartPanel As SmartPanel
+        For Each mySmartPanel In mySmartPanelViewer.SmartPanelCollection
+            RefreshAll(mySmartPanel)
+        Next
+    End Sub
+
+    Public Overloads Overrides Sub RefreshAll(ByRef mySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
+        Dim myInterface As Type
+
+        If Not mySmartPanel.Item(0) Is Nothing Then
+            myInterface = mySmartPanel.Item(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
+
+            If Not myInterface Is Nothing Then
+                If myInterface.IsInterface Then
+                    If Me.IsQueryEmpty(0) Then
+                        If MyParametersOnly Then
+                            Exit Sub
+                        End If
+                    End If
+                End If
+            End If
+        End If
+    End Sub
+
+    Overloads Overrides Sub Execute(ByRef mySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
+        Dim myInterface As Type
+        Dim myIsValid As Boolean
+
+        If Not mySmartPanel.Item(0) Is Nothing Then
+            myInterface = mySmartPanel.Item(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
+
+            If Not myInterface Is Nothing Then
+                If myInterface.IsInterface Then
+                    ' Execution stops early only when Item(0) implements IQuery, query 0 is empty,
+                    ' and only parameters were requested. In every other case the query runs.
+                    If Me.IsQueryEmpty(0) Then
+                        If MyParametersOnly Then
+                            Exit Sub
+                        End If
+                    End If
+                End If
+            End If
+        End If
+
+        Call Me.ExecuteQuery(CType(mySmartPanel.Item(0), Cydalio.Solutions.IQuery))
+
+    End Sub
+
+    Overloads Overrides Sub Execute(ByRef mySmartPanelViewer As Win.Controls.SmartPanelViewer)
+        If mySmartPanelViewer Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanelCollection Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanelCollection.Count <= 0 Then Exit Sub
+
+        Dim mySmartPanel As SmartPanel
+        For Each mySmartPanel In mySmartPanelViewer.SmartPanelCollection
+            ' MyParametersOnly takes its default of False here, so the empty-query early exit in
+            ' the single-panel Execute never applies to this loop.
+            Call Me.Execute(mySmartPanel)
+        Next
+    End Sub
+
+    Overloads Overrides Sub Execute()
+        If SmartPanelViewerCollection Is Nothing Then Exit Sub
+        If SmartPanelViewerCollection.Count <= 0 Then Exit Sub
+
+        Dim mySmartPanelViewer As SmartPanelViewer
+        For Each mySmartPanelViewer In SmartPanelViewerCollection
+            Call Me.Execute(mySmartPanelViewer)
+        Next
+    End Sub
+
+    Protected Overrides Sub OnRaiseCurrentEvent(ByVal MyProperty As Win.OLAP.Source.CVDocumentEvents, ByVal MyData As Object)
+        Dim myForm As Form
+        Dim myInterface As Type
+        Dim myIsTrue As Boolean
+
+        ' The event is recorded before the host window is checked, so mvarCurrentEvent stays
+        ' current even when there is no parent form or status bar.
+        mvarCurrentEvent = MyProperty
+
+        myForm = MyClass.ParentForm
+
+        If myForm Is Nothing Then Exit Sub
+
+        myInterface = myForm.GetType.GetInterface(GetType(IStatusBar).FullName)
+
+        myIsTrue = Not myInterface Is Nothing AndAlso myInterface.IsInterface
+
+        If Not myIsTrue Then Exit Sub
+
+        ' Raw values 0 to 5 sit beside named members. Values 4 and 5, the generate events and
+        ' anything else leave the status bar unchanged.
+        Select Case mvarCurrentEvent
+            Case 0 : CType(myForm, IStatusBar).SetPanelProgress("Connecting...")
+            Case 1 : Call CType(myForm, IStatusBar).Reset()
+            Case 2 : CType(myForm, IStatusBar).SetPanelProgress("Initializing document...")
+            Case 3 : CType(myForm, IStatusBar).SetPanelProgress()
+            Case 4
+            Case 5
+
+            Case CVDocumentEvents.CVDocumentExecuteStarted
+                CType(myForm, IStatusBar).SetPanelProgress("Executing...")
+
+            Case CVDocumentEvents.CVDocumentExecuteCompleted
+                CType(myForm, IStatusBar).SetPanelProgress()
+
+            Case CVDocumentEvents.CVDocumentGenerateStarted
+            Case CVDocumentEvents.CVDocumentGenerateCompleted
+
+            Case Else
+
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' This does nothing unless the parent form implements IStatusBar. In that case it only resets
+    ''' the status bar.
+    ''' </summary>
+    Private Sub InitialiseRibbon()
+        Dim myForm As Form
+        Dim myInterface As Type
+        Dim myIsValid As Boolean
+
+        myForm = MyBase.ParentForm
+
+        If myForm Is Nothing Then Exit Sub
+
+        myInterface = myForm.GetType.GetInterface(GetType(IStatusBar).FullName)
+
+        myIsValid = Not myInterface Is Nothing AndAlso myInterface.IsInterface
+
+        If Not myIsValid Then Exit Sub
+
+        Call CType(myForm, IStatusBar).Reset()
+
+    End Sub
+
+End Class

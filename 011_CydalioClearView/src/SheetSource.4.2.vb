@@ -1,0 +1,342 @@
+Imports Cydalio.Common.Graph
+Imports Cydalio.OlapServer
+Imports Cydalio.Win.Controls
+Imports PowerPanels.Repositories
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+
+Public Class SheetSource
+    Inherits CVReportSheet
+
+
+    ''' <summary>
+    ''' Removes a panel after the user confirms. If no panel is passed, the current panel is
+    ''' used.
+    ''' </summary>
+    Public Overrides Sub RemovePanel(ByVal MyPanel As SmartPanel)
+        Dim Msg As String
+        Dim PV As SmartPanelViewer
+        Dim MyP As PivotTable
+        Dim SP As SmartPanel
+        Dim g As PivotGraph
+        Dim mv As Boolean
+        Dim PanelCount As Integer
+
+        If MyPanel Is Nothing Then
+            MyPanel = CurrentPanel
+        End If
+
+        If MyPanel Is Nothing Then
+            Exit Sub
+        End If
+
+        ' CType throws if the parent is not a SmartPanelViewer. A panel with no parent exits
+        ' quietly.
+        PV = CType(MyPanel.Parent, SmartPanelViewer)
+
+        If PV Is Nothing Then
+            Exit Sub
+        End If
+
+        Msg = _
+            "The selected Panel will be deleted permanently." & vbCrLf
+        Msg = Msg & "Are you sure ?"
+
+        ' The second button (No) is the default, so pressing Enter keeps the panel.
+        If MessageBox.Show(Msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then
+            Exit Sub
+        End If
+
+        If MyPanel.Controls.Count > 0 Then
+            mv = True
+
+            ' Only a control whose direct base class is PivotTable matches here. A control of
+            ' type PivotTable itself, or one derived further down, is not treated as a pivot
+            ' table.
+            If (MyPanel.Controls(0).GetType.BaseType Is GetType(PivotTable)) = mv Then
+                MyP = CType(MyPanel.Controls(0), PivotTable)
+
+                If mvarOwnerDocument IsNot Nothing Then
+                    If MyP.PivotGraphs.Count > 0 Then
+                        ' The chart panels that belong to this pivot table are disposed before
+                        ' the panel itself is removed. This needs the owner document, because
+                        ' the panels are looked up by their PanelID.
+                        For Each g In MyP.PivotGraphs
+                            SP = mvarOwnerDocument.GetPanel(g.PanelID)
+                            If SP IsNot Nothing Then
+                                SP.Dispose()
+                            End If
+                        Next
+                    End If
+                End If
+            End If
+        End If
+
+        PanelCount = PV.Panels.Count
+
+        ' When this is the viewer's only panel, the whole group is removed instead of leaving
+        ' an empty viewer.
+        If PanelCount = 1 Then
+            RemoveGroup(PV, False)
+            Exit Sub
+        End If
+
+        If PanelCount <= 1 Then
+            Exit Sub
+        End If
+
+        PV.Panels.Remove(MyPanel)
+
+        If PV Is Nothing Then
+            Exit Sub
+        End If
+
+        If PV.Panels.Count <= 0 Then
+            Exit Sub
+        End If
+
+        ' The first remaining panel is made active by raising its Enter handler directly.
+        SmartPanel_Enter(PV.Panels(0), EventArgs.Empty)
+
+    End Sub
+    Public Overrides ReadOnly Property PivotGraphSettings() As Cydalio.Common.Graph.PivotGraphSettings
+        Get
+            Return RT.PivotGraphSettings
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Lets the user pick measures from the pivot table in the query's panel and charts them,
+    ''' optionally in a new panel. If the dialog is cancelled or nothing is selected, no chart
+    ''' is added.
+    ''' </summary>
+    Public Overrides Sub AddPivotGraph2dMore(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraphQuery, Optional ByVal MyCreatePanel As Boolean = False)
+        Dim sp As SmartPanel
+        Dim pms As PivotMeasures
+
+        Dim f As DialogSelectPivotGraph2DMeasures
+
+        Dim pt As PivotTable
+        Dim SP2 As SmartPanel
+        Dim pg As PivotGraph
+        Dim pgs As PivotGraphSetting
+        Dim pm As PivotMeasure
+        Dim pg2 As PivotGraph
+        Dim pgs2 As PivotGraphSetting
+
+        If mvarOwnerDocument Is Nothing Then
+            Exit Sub
+        End If
+
+        If MyPivotGraphQuery Is Nothing Then
+            Exit Sub
+        End If
+
+        If String.IsNullOrEmpty(MyPivotGraphQuery.PanelID) Then
+            Exit Sub
+        End If
+
+        sp = mvarOwnerDocument.GetPanel(MyPivotGraphQuery.PanelID)
+
+        If sp Is Nothing Then
+            Exit Sub
+        End If
+
+        If sp.Controls.Count <= 0 Then
+            Exit Sub
+        End If
+
+        If sp.Controls(0).GetType.BaseType IsNot GetType(PivotTable) Then
+            Exit Sub
+        End If
+
+        pt = CType(sp.Controls(0), PivotTable)
+
+        pms = Nothing
+
+        f = New DialogSelectPivotGraph2DMeasures(ParentForm)
+        Try
+            f.Initialize(ImageList16, pt.Measures.Clone)
+            f.ShowDialog(Me)
+            If f.Accepted Then
+                pms = f.SelectedMeasures
+            End If
+        Finally
+            ' The dialog is disposed even if Initialize or ShowDialog throws.
+            If f IsNot Nothing Then f.Dispose()
+        End Try
+
+        If pms Is Nothing Then
+            Exit Sub
+        End If
+
+        If pms.Count <= 0 Then
+            Exit Sub
+        End If
+
+        ' The new panel must be empty. Otherwise nothing is added.
+        If MyCreatePanel Then
+            AddPanel()
+            SP2 = CurrentPanel
+
+            If SP2 Is Nothing Then
+                Exit Sub
+            End If
+
+            If SP2.Controls.Count > 0 Then
+                Exit Sub
+            End If
+        End If
+
+        ' A single selected measure is looked up by name in the table's own measures and gets
+        ' its own chart. Two or more selected measures share one chart.
+        If pms.Count = 1 Then
+            pm = pt.Measures(pms(0).Name)
+
+            If pm Is Nothing Then
+                Exit Sub
+            End If
+
+            pgs = RT.DefaultPivotGraphSetting
+
+            If pgs Is Nothing Then
+                Exit Sub
+            End If
+
+            ' Each chart gets a clone of the default setting. If the clone comes back as
+            ' Nothing, the shared default object is used instead.
+            pgs = CType(pgs.Clone, PivotGraphSetting)
+
+            If pgs Is Nothing Then
+                pgs = RT.DefaultPivotGraphSetting
+            End If
+
+            pg = pt.AddPivotGraph(pgs, pm)
+
+            If pg Is Nothing Then
+                Exit Sub
+            End If
+
+            pg.ImageList16 = ImageList16
+            pg.Initialize()
+            ' Charts always go to mvarCurrentPanel. This is not necessarily the panel that
+            ' holds the pivot table.
+            pg.AttachTo(mvarCurrentPanel)
+            mvarCurrentPanel.Controls.Add(pg)
+            pg.Refresh()
+
+            RefreshPanels()
+            Exit Sub
+        End If
+
+        If pms.Count <= 1 Then
+            Exit Sub
+        End If
+
+        pgs2 = RT.DefaultPivotGraphSetting
+
+        If pgs2 Is Nothing Then
+            Exit Sub
+        End If
+
+        pgs2 = CType(pgs2.Clone, PivotGraphSetting)
+
+        If pgs2 Is Nothing Then
+            pgs2 = RT.DefaultPivotGraphSetting
+        End If
+
+        pg2 = pt.AddPivotGraph(pgs2, pms)
+
+        If pg2 Is Nothing Then
+            Exit Sub
+        End If
+
+        pg2.ImageList16 = ImageList16
+        pg2.Initialize()
+        pg2.AttachTo(mvarCurrentPanel)
+        mvarCurrentPanel.Controls.Add(pg2)
+        pg2.Refresh()
+
+        RefreshPanels()
+
+    End Sub
+
+    ''' <summary>
+    ''' Adds a chart for the one measure named by the query's UniqueName. It exits without a
+    ''' chart if that measure is not in the table.
+    ''' </summary>
+    Public Overrides Sub AddPivotGraph2d(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraphQuery)
+        Dim sp As SmartPanel
+        Dim g2 As PivotGraph
+        Dim pgs As PivotGraphSetting
+        Dim m As PivotMeasure
+        Dim p As PivotTable
+
+        If mvarOwnerDocument Is Nothing Then
+            Exit Sub
+        End If
+
+        If MyPivotGraphQuery Is Nothing Then
+            Exit Sub
+        End If
+
+        If String.IsNullOrEmpty(MyPivotGraphQuery.PanelID) Then
+            Exit Sub
+        End If
+
+        If String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName) Then
+            Exit Sub
+        End If
+
+        sp = mvarOwnerDocument.GetPanel(MyPivotGraphQuery.PanelID)
+
+        If sp Is Nothing Then
+            Exit Sub
+        End If
+
+        If sp.Controls.Count <= 0 Then
+            Exit Sub
+        End If
+
+        If sp.Controls(0).GetType.BaseType IsNot GetType(PivotTable) Then
+            Exit Sub
+        End If
+
+        p = CType(sp.Controls(0), PivotTable)
+
+        m = p.Measures(MyPivotGraphQuery.UniqueName)
+
+        If m Is Nothing Then
+            Exit Sub
+        End If
+
+        pgs = RT.DefaultPivotGraphSetting
+
+        If pgs Is Nothing Then
+            Exit Sub
+        End If
+
+        pgs = CType(pgs.Clone, PivotGraphSetting)
+
+        If pgs Is Nothing Then
+            pgs = RT.DefaultPivotGraphSetting
+        End If
+
+        g2 = p.AddPivotGraph(pgs, m)
+
+        If g2 Is Nothing Then
+            Exit Sub
+        End If
+
+        g2.ImageList16 = ImageList16
+        g2.Initialize()
+        g2.AttachTo(mvarCurrentPanel)
+        mvarCurrentPanel.Controls.Add(g2)
+        g2.Refresh()
+
+        RefreshPanels()
+    End Sub
+End Class

@@ -1,0 +1,419 @@
+Option Strict Off
+Imports System.Data.SqlClient
+Imports Microsoft.Win32
+Imports System.DirectoryServices
+
+Imports Cydalio.Solutions
+Imports Cydalio.Common.Graph
+Imports Cydalio.Common.Olap
+Imports Cydalio.Common.Storage.Security
+Imports Cydalio.Common.Storage.FileSystem
+Imports Cydalio.Common.Utility.Compress
+
+Imports Cydalio.Win.Connection
+
+Imports Cydalio.DBServer
+
+Imports Cydalio.ReportingServices
+Imports Cydalio.OlapServer
+Imports Cydalio.Win.Controls
+
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.Controls.CSharp
+Imports C1.Win.C1Ribbon
+
+Imports C1Chart = C1.Win.C1Chart
+
+
+Imports Cydalio.Win.SQL
+
+Imports C1.Win.C1Command
+Imports C1.Win.C1FlexGrid
+
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+
+Imports Cydalio.Olap.Data
+Imports Cydalio.BIAnalysis.Segmentation
+
+Partial Public Class SheetSource
+    Inherits CVReportSheet
+
+    ''' <summary>
+    ''' Asks the user which measures to chart from the first item of the panel named by PanelID,
+    ''' then adds a column chart of them to the current panel. Any failed check, cancel or empty
+    ''' choice ends the call with nothing added.
+    ''' </summary>
+    Public Overloads Overrides Sub AddPivotGraph2dMore(ByVal MyPivotGraphQuery As PivotGraphQuery, Optional ByVal MyCreatePanel As Boolean = False)
+
+        Dim MyPanel As SmartPanel
+        Dim MyPivotGraph As PivotGraph
+        Dim MyPivotGraphSetting As PivotGraphSetting
+        Dim MyPivotTable As PivotTable
+        Dim MyPivotMeasures1 As PivotMeasures
+        Dim MyPivotMeasures2 As PivotMeasures
+        Dim MyCurrentPanel As SmartPanel
+
+        If mvarOwnerDocument Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If MyPivotGraphQuery Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If Utility.IsNullOrEmptyString(MyPivotGraphQuery.PanelID) = True Then
+
+            Exit Sub
+
+        End If
+
+        MyPanel = mvarOwnerDocument.Panels(MyPivotGraphQuery.PanelID)
+
+        If MyPanel Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If MyPanel.Items.Count <= 0 Then
+
+            Exit Sub
+
+        End If
+
+        ' Only the first item of the source panel is checked, and only a type whose direct
+        ' base type is PivotTable gets through.
+        If MyPanel.Items(0).GetType().BaseType Is GetType(PivotTable) Then
+
+            MyPivotTable = CType(MyPanel.Items(0), PivotTable)
+
+            MyPivotMeasures1 = Nothing
+
+            MyPivotMeasures2 = Nothing
+
+            Using MyDialogSelectGraphMeasures_New As New DialogSelectGraphMeasures(Me.ParentForm)
+
+                With MyDialogSelectGraphMeasures_New
+
+                    .PopulateMeasures(Me.ImageList16, MyPivotTable.GetMeasures())
+
+                End With
+
+                If MyDialogSelectGraphMeasures_New.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+
+                    MyPivotMeasures1 = MyDialogSelectGraphMeasures_New.Value1
+
+                    MyPivotMeasures2 = MyDialogSelectGraphMeasures_New.Value2
+
+                End If
+
+            End Using
+
+            ' A cancelled dialog leaves both selections as Nothing, so cancel and an empty
+            ' choice both stop here. Value2 may still be Nothing and is passed on as is.
+            If MyPivotMeasures1 Is Nothing Then
+
+                Exit Sub
+
+            End If
+
+            If MyPivotMeasures1.Count <= 0 Then
+
+                Exit Sub
+
+            End If
+
+            ' The new panel becomes the current panel, which receives the graph. If it already
+            ' holds items, nothing is added to it.
+            If MyCreatePanel = True Then
+
+                AddReportPanel()
+
+                MyCurrentPanel = Me.CurrentPanel
+
+                If MyCurrentPanel Is Nothing Then
+
+                    Exit Sub
+
+                End If
+
+                If MyCurrentPanel.Items.Count > 0 Then
+
+                    Exit Sub
+
+                End If
+
+            End If
+
+            MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+
+            If MyPivotGraphSetting Is Nothing Then
+
+                Exit Sub
+
+            End If
+
+            ' The chart is built from a copy so that changes made while drawing do not alter
+            ' the stored setting. If Clone returns Nothing, the stored instance itself is
+            ' used.
+            MyPivotGraphSetting = MyPivotGraphSetting.Clone()
+
+            If MyPivotGraphSetting Is Nothing Then
+
+                MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+
+            End If
+
+            MyPivotGraph = MyPivotTable.GetPivotGraph(MyPivotGraphSetting, MyPivotMeasures1, MyPivotMeasures2)
+
+            If MyPivotGraph Is Nothing = False Then
+
+                MyPivotGraph.ImageList16 = Me.ImageList16
+
+                MyPivotGraph.Initialize()
+
+                ' The graph goes into the current panel, not into the panel named by PanelID.
+                MyPivotGraph.Add(mvarCurrentPanel)
+
+                mvarCurrentPanel.Items.Add(MyPivotGraph)
+
+                MyPivotGraph.Refresh()
+
+                SetReportLayout_Free()
+
+            End If
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Builds a chart from the first item of the panel named by PanelID. The item must be a
+    ''' pivot table, rank/trend table or segmentation control, either exactly or as a direct
+    ''' subclass. Any other type matches no case and adds nothing.
+    ''' </summary>
+    Public Overloads Overrides Sub AddPivotGraph2d(ByVal MyPivotGraphQuery As PivotGraphQuery)
+
+        Dim MyPanel As SmartPanel
+        Dim MyPivotGraph As PivotGraph
+        Dim MyPivotGraphSetting As PivotGraphSetting
+        Dim MyPivotMeasure As PivotMeasure
+        Dim MyPivotTable As PivotTable
+        Dim MyPivotMeasures1 As PivotMeasures
+        Dim MyPivotMeasures2 As PivotMeasures
+        Dim MyRankTrendTable As RankTrendTable
+
+        Dim MyRankTrendTableGraph As PivotGraph
+        Dim MyRankTrendTableGraphSetting As PivotGraphSetting
+        Dim MySegmentationControl As SegmentationControl
+        Dim MyFrequencyDistributionChart As PivotGraph
+        Dim MyFrequencyDistributionChartSetting As PivotGraphSetting
+
+        If mvarOwnerDocument Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If MyPivotGraphQuery Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If Utility.IsNullOrEmptyString(MyPivotGraphQuery.PanelID) = True Then
+
+            Exit Sub
+
+        End If
+
+        ' UniqueName is required for every source kind, even though only the pivot table
+        ' branch reads it here.
+        If Utility.IsNullOrEmptyString(MyPivotGraphQuery.UniqueName) = True Then
+
+            Exit Sub
+
+        End If
+
+        MyPanel = mvarOwnerDocument.Panels(MyPivotGraphQuery.PanelID)
+
+        If MyPanel Is Nothing Then
+
+            Exit Sub
+
+        End If
+
+        If MyPanel.Items.Count <= 0 Then
+
+            Exit Sub
+
+        End If
+
+        Select Case True
+
+            Case MyPanel.Items(0).GetType() Is GetType(PivotTable) OrElse _
+                 MyPanel.Items(0).GetType().BaseType Is GetType(PivotTable)
+
+                MyPivotTable = CType(MyPanel.Items(0), PivotTable)
+
+                ' An unknown UniqueName stops the call without a message.
+                MyPivotMeasure = MyPivotTable.GetMeasure(MyPivotGraphQuery.UniqueName)
+
+                If MyPivotMeasure Is Nothing Then
+
+                    Exit Sub
+
+                End If
+
+                ' Pivot tables always get a column chart. The other branches use the chart
+                ' type from the query.
+                MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+
+                If MyPivotGraphSetting Is Nothing Then
+
+                    Exit Sub
+
+                End If
+
+                MyPivotGraphSetting = MyPivotGraphSetting.Clone()
+
+                If MyPivotGraphSetting Is Nothing Then
+
+                    MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+
+                End If
+
+                ' The second list is always created, so GetPivotGraph receives an empty list
+                ' rather than Nothing when there is no second measure.
+                MyPivotMeasures1 = New PivotMeasures
+
+                MyPivotMeasures2 = New PivotMeasures
+
+                MyPivotMeasures1.Add(MyPivotMeasure)
+
+                ' Cleared so that a blank or unresolved UniqueName2 leaves the second list
+                ' empty. Without this, the first measure would be added to it again.
+                MyPivotMeasure = Nothing
+
+                If Utility.IsNullOrEmptyString(MyPivotGraphQuery.UniqueName2) = False Then
+
+                    MyPivotMeasure = MyPivotTable.GetMeasure(MyPivotGraphQuery.UniqueName2)
+
+                End If
+
+                If MyPivotMeasure Is Nothing = False Then
+
+                    MyPivotMeasures2.Add(MyPivotMeasure)
+
+                End If
+
+                MyPivotGraph = MyPivotTable.GetPivotGraph(MyPivotGraphSetting, MyPivotMeasures1, MyPivotMeasures2)
+
+                If MyPivotGraph Is Nothing = False Then
+
+                    MyPivotGraph.ImageList16 = Me.ImageList16
+
+                    MyPivotGraph.Initialize()
+
+                    MyPivotGraph.Add(mvarCurrentPanel)
+
+                    mvarCurrentPanel.Items.Add(MyPivotGraph)
+
+                    MyPivotGraph.Refresh()
+
+                    SetReportLayout_Free()
+
+                End If
+
+            Case MyPanel.Items(0).GetType() Is GetType(RankTrendTable) OrElse _
+                 MyPanel.Items(0).GetType().BaseType Is GetType(RankTrendTable)
+
+                MyRankTrendTable = CType(MyPanel.Items(0), RankTrendTable)
+
+                ' The cloned setting and the whole query are handed to the table, which reads
+                ' its own fields from the query.
+                MyRankTrendTableGraphSetting = GetPivotGraphSetting(MyPivotGraphQuery.Type)
+
+                If MyRankTrendTableGraphSetting Is Nothing Then
+
+                    Exit Sub
+
+                End If
+
+                MyRankTrendTableGraphSetting = MyRankTrendTableGraphSetting.Clone()
+
+                If MyRankTrendTableGraphSetting Is Nothing Then
+
+                    MyRankTrendTableGraphSetting = GetPivotGraphSetting(MyPivotGraphQuery.Type)
+
+                End If
+
+                MyRankTrendTableGraph = MyRankTrendTable.GetGraph(MyRankTrendTableGraphSetting, MyPivotGraphQuery)
+
+                If MyRankTrendTableGraph Is Nothing = False Then
+
+                    MyRankTrendTableGraph.ImageList16 = Me.ImageList16
+
+                    MyRankTrendTableGraph.Initialize()
+
+                    MyRankTrendTableGraph.Add(mvarCurrentPanel)
+
+                    mvarCurrentPanel.Items.Add(MyRankTrendTableGraph)
+
+                    MyRankTrendTableGraph.Refresh()
+
+                    SetReportLayout_Free()
+
+                End If
+
+            Case MyPanel.Items(0).GetType() Is GetType(SegmentationControl) OrElse _
+                 MyPanel.Items(0).GetType().BaseType Is GetType(SegmentationControl)
+
+                MySegmentationControl = CType(MyPanel.Items(0), SegmentationControl)
+
+                ' Same flow as the rank/trend branch: setting chosen by query type, cloned
+                ' with fallback, then built by the control.
+                MyFrequencyDistributionChartSetting = GetPivotGraphSetting(MyPivotGraphQuery.Type)
+
+                If MyFrequencyDistributionChartSetting Is Nothing Then
+
+                    Exit Sub
+
+                End If
+
+                MyFrequencyDistributionChartSetting = MyFrequencyDistributionChartSetting.Clone()
+
+                If MyFrequencyDistributionChartSetting Is Nothing Then
+
+                    MyFrequencyDistributionChartSetting = GetPivotGraphSetting(MyPivotGraphQuery.Type)
+
+                End If
+
+                MyFrequencyDistributionChart = MySegmentationControl.GetGraph(MyFrequencyDistributionChartSetting, MyPivotGraphQuery)
+
+                If MyFrequencyDistributionChart Is Nothing = False Then
+
+                    MyFrequencyDistributionChart.ImageList16 = Me.ImageList16
+
+                    MyFrequencyDistributionChart.Initialize()
+
+                    MyFrequencyDistributionChart.Add(mvarCurrentPanel)
+
+                    mvarCurrentPanel.Items.Add(MyFrequencyDistributionChart)
+
+                    MyFrequencyDistributionChart.Refresh()
+
+                    SetReportLayout_Free()
+
+                End If
+
+        End Select
+
+    End Sub
+
+End Class

@@ -1,0 +1,279 @@
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+
+
+Partial Public Class SolutionSource
+    Inherits TreeView
+    Implements ISuperToolTip, IColorSchema, ILicense
+
+#Region " Constructor "
+
+#End Region
+
+#Region " Declarations "
+
+#End Region ' Declarations
+
+#Region " Shortcuts Menu Handlings "
+    ' --------------------------------------------------------------------------------
+    ' a. Open
+    ' b. New Sub-folder
+    ' c. Cut
+    ' d. Copy
+    ' e. Paste
+    ' f. Rename
+    ' g. Delete
+    ' --------------------------------------------------------------------------------
+
+#Region " Menu Execute "
+    ''' <summary>
+    ''' Opens the file in the menu item's tag, but only if the client does not already have that
+    ''' file open. Otherwise the click does nothing.
+    ''' </summary>
+    Private Sub OnMenuExecute(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oMenuItem As ToolStripMenuItem
+
+        If MySender Is Nothing Then Exit Sub
+        ' Only an exact ToolStripMenuItem passes this check. A subclass of it is ignored.
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then Exit Sub
+
+        oMenuItem = CType(MySender, ToolStripMenuItem)
+        If oMenuItem Is Nothing Then Exit Sub
+
+        If oMenuItem.Tag Is Nothing Then Exit Sub
+
+        ' Check MetaData Type
+        If oMenuItem.Tag.GetType() IsNot GetType(SolutionFile) Then Exit Sub
+
+        If Not CType(Me.Client, ISolutionClientObjects).IsSolutionFileOpened(CType(oMenuItem.Tag, SolutionFile)) Then
+            Execute(CType(oMenuItem.Tag, SolutionFile))
+        End If
+
+    End Sub
+#End Region ' Menu Execute
+
+#Region " Menu Cut "
+    Private Sub OnMenuCut(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oMenuItem As ToolStripMenuItem
+
+        ' Clearing the pending item first means a cut rejected by any check below leaves nothing
+        ' to paste.
+        mvarPPCopyObject = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then Exit Sub
+
+        oMenuItem = CType(MySender, ToolStripMenuItem)
+        If oMenuItem Is Nothing Then Exit Sub
+
+        If oMenuItem.Tag Is Nothing Then Exit Sub
+
+        ' Unlike copy, cut needs a selected node that has a tag.
+        If mvarSelectedNode Is Nothing Then
+            Exit Sub
+        End If
+
+        If mvarSelectedNode.Tag Is Nothing Then Exit Sub
+
+        ' Check MetaData Type
+        Select Case True
+            ' Cut accepts only folders and files. A data source can only be copied.
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFolder)
+                ' Create a copy object
+                mvarPPCopyObject = New PPCopyObject(oMenuItem.Tag, PPCopyObject.OperationEnum.Cut)
+
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFile)
+                ' Create a copy object
+                mvarPPCopyObject = New PPCopyObject(oMenuItem.Tag, PPCopyObject.OperationEnum.Cut)
+        End Select
+
+    End Sub
+#End Region ' Menu Cut
+
+#Region " Menu Copy "
+    Private Sub OnMenuCopy(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oMenuItem As ToolStripMenuItem
+
+        mvarPPCopyObject = Nothing
+
+        If MySender Is Nothing Then Exit Sub
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then Exit Sub
+
+        oMenuItem = CType(MySender, ToolStripMenuItem)
+        If oMenuItem Is Nothing Then Exit Sub
+
+        If oMenuItem.Tag Is Nothing Then Exit Sub
+
+        ' Check MetaData Type
+        Select Case True
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFolder)
+                ' Create a copy object
+                mvarPPCopyObject = New PPCopyObject(oMenuItem.Tag, PPCopyObject.OperationEnum.Copy)
+
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFile)
+                ' Create a copy object
+                mvarPPCopyObject = New PPCopyObject(oMenuItem.Tag, PPCopyObject.OperationEnum.Copy)
+
+            Case oMenuItem.Tag.GetType() Is GetType(DataSource)
+                ' Create a copy object
+                mvarPPCopyObject = New PPCopyObject(oMenuItem.Tag, PPCopyObject.OperationEnum.Copy)
+        End Select
+
+    End Sub
+#End Region ' Menu Copy
+
+#Region " Menu Paste "
+    ''' <summary>
+    ''' Pasting does not clear the pending item and never looks at its Cut or Copy operation, so the
+    ''' same item can be pasted again.
+    ''' </summary>
+    Private Sub OnMenuPaste(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim oMenuItem As ToolStripMenuItem
+        Dim oDSC As DataSourceClient
+        Dim oDS As DataSource
+        Dim vNewName As String
+        Dim oCopyDS As DataSource
+        Dim oApplicationError As ErrorInfo.ApplicationError
+        Dim oTargetFolder As SolutionFolder
+
+        If mvarSelectedNode Is Nothing Then Return
+
+        If mvarSelectedNode.Tag Is Nothing Then Return
+
+        ' insert a new item
+        If mvarPPCopyObject Is Nothing Then Return
+
+        If mvarPPCopyObject.Tag Is Nothing Then Return
+
+        If MySender Is Nothing Then Exit Sub
+        If MySender.GetType() IsNot GetType(ToolStripMenuItem) Then Exit Sub
+
+        oMenuItem = CType(MySender, ToolStripMenuItem)
+        If oMenuItem Is Nothing Then Exit Sub
+
+        If oMenuItem.Tag Is Nothing Then Exit Sub
+
+        ' Check MetaData Type
+        Select Case True
+            Case oMenuItem.Tag.GetType() Is GetType(DataSourceClient)
+                oDSC = CType(oMenuItem.Tag, DataSourceClient)
+
+                If mvarPPCopyObject.Tag.GetType() Is GetType(DataSource) Then
+                    oCopyDS = CType(mvarPPCopyObject.Tag, DataSource)
+                    ' The copied data source's client supplies the connection string compared
+                    ' below, so without a client nothing is pasted.
+                    If oCopyDS.Client Is Nothing Then Return
+
+                    vNewName = oDSC.GetNewName(oCopyDS)
+
+                    ' Escape (Operation Canceled)
+                    If String.IsNullOrEmpty(vNewName) Then
+                        Return
+                    End If
+
+                    oDS = Nothing
+
+                    ' Same connection string, or the ID already exists on the target, uses the
+                    ' two-argument Copy. Any other case also passes DeepLook.
+                    If String.Equals(oDSC.Connection.ConnectionString, oCopyDS.Client.Connection.ConnectionString) Then
+                        oDS = CType(oCopyDS.Copy(oDSC, vNewName), DataSource)
+                    ElseIf oDSC.IsDataSourceIDExists(oCopyDS) Then
+                        oDS = CType(oCopyDS.Copy(oDSC, vNewName), DataSource)
+                    Else
+                        oDS = CType(oCopyDS.Copy(oDSC, vNewName, oCopyDS.DeepLook), DataSource)
+                    End If
+
+                    If oDS IsNot Nothing Then
+                        oApplicationError = Nothing
+
+                        ' If registration fails without returning an error, a generic critical
+                        ' error is built, so a message is always shown.
+                        If Not oDSC.RegisterDatasource(oDS, oApplicationError) Then
+                            If oApplicationError Is Nothing Then
+                                oApplicationError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.Application, ErrorInfo.ErrorSeverityEnum.Critical, 65535, "DataSource is not valid.", "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: RegisterDatasource()")
+                            End If
+
+                            MessageBox.Show(Me, oApplicationError.Message, "Error creating Data Source", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            Return
+                        End If
+
+                        ' This runs only after the copy is created and registered.
+                        MenuRibbonToolsReports()
+                    End If
+                End If
+
+            ' The new node is added under the selected node, so the menu item's folder is expected
+            ' to be that node's folder.
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFolder)
+                oTargetFolder = CType(oMenuItem.Tag, SolutionFolder)
+
+                ' An exception from AddItem or node creation is caught here, and no message is
+                ' shown.
+                Try
+                    Select Case True
+                        Case mvarPPCopyObject.Tag.GetType() Is GetType(SolutionFolder)
+                            ' Add Folder
+                            ' ------------
+                            ' Add New Folder
+                            Dim newFolder As SolutionFolder = Nothing
+                            ' Create a child node
+                            Dim vNode As TreeNode
+
+                            ' When AddItem returns Nothing, no node is added.
+                            newFolder = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFolder), Nothing)
+                            If newFolder IsNot Nothing Then
+                                vNode = New TreeNode(newFolder.Title)
+                                vNode.ImageIndex = 9
+                                vNode.SelectedImageIndex = 9
+                                ' The folder node gets a child so the tree draws an expand button
+                                ' for it.
+                                vNode.Tag = newFolder
+
+                                ' Add Dummy Node
+                                vNode.Nodes.Add(New TreeNode("_node_Dummy_"))
+
+                                ' Add Empty Node
+                                mvarSelectedNode.Nodes.Add(vNode)
+                            End If
+
+                        Case mvarPPCopyObject.Tag.GetType() Is GetType(SolutionFile)
+                            ' Add New File
+                            Dim newFile As SolutionFile = Nothing
+                            ' Print File
+                            Dim oTreeNode As TreeNode
+
+                            newFile = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFile), Nothing)
+                            If newFile IsNot Nothing Then
+                                ' Print File
+                                oTreeNode = New TreeNode(newFile.Title)
+                                oTreeNode.ImageIndex = 36
+                                oTreeNode.SelectedImageIndex = 36
+                                oTreeNode.Tag = newFile
+
+                                ' When HasDummyNode reports a placeholder, all children are
+                                ' cleared first, so the placeholder does not stay beside the real
+                                ' file.
+                                If HasDummyNode(mvarSelectedNode) Then
+                                    mvarSelectedNode.Nodes.Clear()
+                                End If
+
+                                mvarSelectedNode.Nodes.Add(oTreeNode)
+                            End If
+                    End Select
+
+                Catch ex As Exception
+
+                End Try
+
+            ' Pasting onto a file does nothing.
+            Case oMenuItem.Tag.GetType() Is GetType(SolutionFile)
+                Exit Sub
+        End Select
+
+    End Sub
+#End Region ' Menu Paste
+
+#End Region ' Shortcuts Menu Handlings
+
+
+End Class

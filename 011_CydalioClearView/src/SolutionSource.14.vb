@@ -1,0 +1,375 @@
+Imports C1.C1Excel
+Imports C1.Win.C1Command
+Imports C1.Win.C1Report
+Imports Cydalio.Connectors
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Win
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Common.Constants
+Imports Cydalio.OleDB
+Imports Cydalio.ClearView.Designers
+Imports Cydalio.ClearView.Designers.Grid
+Imports Cydalio.ClearView.Designers.Chart
+Imports Cydalio.ClearView.Designers.Report
+Imports Cydalio.ClearView.Editors
+Imports Cydalio.Solutions
+Imports Cydalio.OleDB.Repositories
+Imports Cydalio.Win.MSDAX.Source
+Imports SolutionDS
+Imports Cydalio.Common
+Imports Cydalio.Win.MSSQL.Source
+Imports Cydalio.SqlParser
+Imports Cydalio.OlapParser
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Win.Designer.DataDesigner
+
+Imports Cydalio.DbParser
+Imports Cydalio.Solutions.Repositories
+
+
+Partial Public Class SolutionSource
+    Inherits TreeView
+    Implements Cydalio.Common.ISuperToolTip
+    Implements Cydalio.Common.IColorSchema
+    Implements Cydalio.Common.ILicense
+
+#Region " Properties "
+
+#End Region
+
+
+#Region " Menu Events "
+    Private Sub OnMenuRename(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim ToolStripMenuItem As ToolStripMenuItem
+        Dim TypeComparison As Boolean
+
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        ' This is an exact type match, so a class derived from ToolStripMenuItem is ignored here.
+        If Not MySender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
+            Exit Sub
+        End If
+
+        ToolStripMenuItem = CType(MySender, System.Windows.Forms.ToolStripMenuItem)
+
+        If ToolStripMenuItem Is Nothing Then
+            Exit Sub
+        End If
+
+        If ToolStripMenuItem.Tag Is Nothing Then
+            Exit Sub
+        End If
+
+        TypeComparison = True
+
+        ' Each branch matches the tag's exact runtime type. A class derived from DataSource,
+        ' SolutionFolder or SolutionFile falls through to the Else branch and clears the flag.
+        If TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.DataSource)) Then
+
+            ' The flag is set before BeginEdit, so it already holds when label editing starts.
+            AllowRename = True
+            ' BeginEdit is skipped when the node is already in edit mode, so a repeated menu click
+            ' does not restart editing.
+            If Not Me.SelectedNode.IsEditing Then
+                Me.SelectedNode.BeginEdit()
+            End If
+
+        ElseIf TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.SolutionFolder)) Then
+
+            AllowRename = True
+            If Not Me.SelectedNode.IsEditing Then
+                Me.SelectedNode.BeginEdit()
+            End If
+
+        ElseIf TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.SolutionFile)) Then
+
+            AllowRename = True
+            If Not Me.SelectedNode.IsEditing Then
+                Me.SelectedNode.BeginEdit()
+            End If
+
+        Else
+
+            ' Any other tag type clears the flag and starts no edit.
+            AllowRename = False
+
+        End If
+
+    End Sub
+
+    Private Sub OnMenuProperties(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+
+    End Sub
+
+#End Region
+
+
+#Region " Menu, Toolbar, Button Events "
+
+    ''' <summary>
+    ''' Opens the editor that matches the query type of the report panel. Only a panel whose exact
+    ''' type is ReportPanel is handled, and a PivotQuery, SqlQuery or DAXQuery must match exactly.
+    ''' Any other type returns without showing a dialog.
+    ''' </summary>
+    Private Sub OnEditSelectedObject(ByVal MyReportPanelType As Cydalio.Solutions.ReportPanelType, ByVal MySolutionFile As Cydalio.Solutions.SolutionFile)
+        Dim CurrentPowerPanel As IPowerPanel
+        Dim ReportPanel As Cydalio.Solutions.ReportPanel
+        Dim PivotQuery As Cydalio.Solutions.PivotQuery
+        Dim DataSourceObject As Cydalio.Solutions.DataSource
+        Dim OlapCube As Cydalio.Connectors.Olap.Cube
+        Dim PowerMDXDesigner As PowerMDXDesigner
+        Dim SqlDataSource As Cydalio.Solutions.DataSource
+        Dim SqlQuery As Cydalio.Solutions.SqlQuery
+        Dim PowerSQLEditor As PowerSQLEditor
+        Dim DAXDataSource As Cydalio.Solutions.DataSource
+        Dim DAXQuery As Cydalio.Solutions.DAXQuery
+        Dim PowerDAXEditor As PowerDAXEditor
+        Dim TypeComparison As Boolean
+
+        CurrentPowerPanel = CType(GetActivePowerPanel(), IPowerPanel)
+
+        If CurrentPowerPanel Is Nothing Then
+            Exit Sub
+        End If
+
+        If MyReportPanelType.Panel Is Nothing Then
+            Exit Sub
+        End If
+
+        If MyReportPanelType.Panel.GetType Is GetType(Cydalio.Solutions.ReportPanel) Then
+
+            ReportPanel = CType(MyReportPanelType.Panel, Cydalio.Solutions.ReportPanel)
+
+            If ReportPanel.Query Is Nothing Then
+                Exit Sub
+            End If
+
+            TypeComparison = True
+
+            If TypeComparison = (ReportPanel.Query.GetType Is GetType(Cydalio.Solutions.PivotQuery)) Then
+
+                PivotQuery = CType(ReportPanel.Query, Cydalio.Solutions.PivotQuery)
+
+                ' Pivot queries in Linked usage mode never open the designer from here.
+                If PivotQuery.UsageMode <> Cydalio.Solutions.QueryUsageMode.Linked Then
+
+                    DataSourceObject = CType(PivotQuery.DataSource, Cydalio.Solutions.DataSource)
+
+                    If DataSourceObject IsNot Nothing Then
+
+                        ' The pivot designer opens only when the data source's parent is a cube
+                        ' with at least one member.
+                        OlapCube = CType(DataSourceObject.Parent, Cydalio.Connectors.Olap.Cube)
+
+                        If OlapCube Is Nothing Then
+                            Exit Sub
+                        End If
+
+                        If OlapCube.Members Is Nothing Then
+                            Exit Sub
+                        End If
+
+                        If OlapCube.Members.Count <= 0 Then
+                            Exit Sub
+                        End If
+
+                        PowerMDXDesigner = New PowerMDXDesigner(CurrentPowerPanel, PivotQuery)
+
+                        ' The Finally block disposes the dialog even when Initialise or
+                        ' InitialisePivotTable throws.
+                        Try
+                            PowerMDXDesigner.Initialise()
+                            PowerMDXDesigner.InitialisePivotTable(PivotQuery)
+                            PowerMDXDesigner.ShowDialog(Me)
+                        Finally
+                            If PowerMDXDesigner IsNot Nothing Then
+                                PowerMDXDesigner.Dispose()
+                            End If
+                        End Try
+
+                    End If
+
+                End If
+
+            ElseIf TypeComparison = (ReportPanel.Query.GetType Is GetType(Cydalio.Solutions.SqlQuery)) Then
+
+                ' SQL and DAX queries have no usage-mode check. They need only a data source.
+                SqlQuery = CType(ReportPanel.Query, Cydalio.Solutions.SqlQuery)
+
+                SqlDataSource = CType(SqlQuery.DataSource, Cydalio.Solutions.DataSource)
+
+                If SqlDataSource Is Nothing Then
+                    Exit Sub
+                End If
+
+                PowerSQLEditor = New PowerSQLEditor(CurrentPowerPanel, SqlQuery)
+                Try
+                    PowerSQLEditor.Initialise()
+                    PowerSQLEditor.ShowDialog(Me)
+                Finally
+                    If Not (PowerSQLEditor Is Nothing) Then
+                        PowerSQLEditor.Dispose()
+                    End If
+                End Try
+
+            ElseIf TypeComparison = (ReportPanel.Query.GetType Is GetType(Cydalio.Solutions.DAXQuery)) Then
+
+                DAXQuery = CType(ReportPanel.Query, Cydalio.Solutions.DAXQuery)
+
+                DAXDataSource = CType(DAXQuery.DataSource, Cydalio.Solutions.DataSource)
+
+                If DAXDataSource Is Nothing Then
+                    Exit Sub
+                End If
+
+                PowerDAXEditor = New PowerDAXEditor(CurrentPowerPanel, DAXQuery)
+                Try
+                    PowerDAXEditor.Initialise()
+                    PowerDAXEditor.ShowDialog(Me)
+                Finally
+                    If Not (PowerDAXEditor Is Nothing) Then
+                        PowerDAXEditor.Dispose()
+                    End If
+                End Try
+
+            End If
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Lets the user pick an OLAP data source and design a query for it, then returns the resulting
+    ''' parser builder. Returns Nothing when there is no solution manager or solution, no data
+    ''' source client, no selection, a cube without members, no active power panel, or when the
+    ''' designer is closed without applying. Callers must handle Nothing.
+    ''' </summary>
+    Friend Function GetParserBuilder() As Cydalio.OlapParser.ParserBuilder
+        Dim IBaseDocument As Cydalio.Win.OLAP.Source.IBaseDocument
+        Dim DataSource As Cydalio.Solutions.DataSource
+        Dim Solution As Cydalio.Solutions.Solution
+        Dim DialogueSelectDataSource As Cydalio.Win.Connection.DialogSelectDataSource
+        Dim OlapCube As Cydalio.Connectors.Olap.Cube
+        Dim CurrentPowerPanel As IPowerPanel
+        Dim OlapSourceBuilder As Cydalio.OlapParser.ParserBuilder
+        Dim PowerMDXDesigner As PowerMDXDesigner
+
+        If Me.SolutionManager Is Nothing Then
+            Return Nothing
+        End If
+
+        If Me.SolutionManager.Solutions.Count = 0 Then
+            Return Nothing
+        End If
+
+        Solution = Nothing
+
+        ' The solution attached to this workbook's document is preferred. Otherwise the first
+        ' loaded solution is used.
+        IBaseDocument = CType(Me.ParentPanel.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
+
+        '<summary>
+        '-Only if this workbook contains the solution document
+        '</summary>
+        If IBaseDocument IsNot Nothing AndAlso IBaseDocument.BaseSolution IsNot Nothing Then
+            Solution = CType(IBaseDocument.BaseSolution, Cydalio.Solutions.Solution)
+        End If
+
+        If Solution Is Nothing Then
+            Solution = Me.SolutionManager.Solutions(0)
+        End If
+
+        If Solution Is Nothing Then
+            Return Nothing
+        End If
+
+        If Solution.DataSourceClient Is Nothing Then
+            Return Nothing
+        End If
+
+        DataSource = Nothing
+
+        DialogueSelectDataSource = New Cydalio.Win.Connection.DialogSelectDataSource(CType(Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient), CType(Me.ParentPanel.ImageList, System.Windows.Forms.ImageList), "MSOLAP", Me.ColorSchema, Me)
+        Try
+            DialogueSelectDataSource.License = Me.License
+            DialogueSelectDataSource.ShowDialog(Me)
+
+            ' A data source is taken only when the dialog reports a confirmed selection. Otherwise
+            ' DataSource stays Nothing and the function returns Nothing.
+            If DialogueSelectDataSource.IsSelected AndAlso DialogueSelectDataSource.SelectedDataSource IsNot Nothing Then
+                DataSource = CType(DialogueSelectDataSource.SelectedDataSource, Cydalio.Solutions.DataSource)
+            End If
+        Finally
+            If DialogueSelectDataSource IsNot Nothing Then
+                DialogueSelectDataSource.Dispose()
+            End If
+        End Try
+
+        If DataSource Is Nothing Then
+            Return Nothing
+        End If
+
+        '<summary>
+        '-Set the datasource to root cube
+        '-If datasource is set to root cube then check the cubes
+        '</summary>
+        OlapCube = CType(DataSource.Parent, Cydalio.Connectors.Olap.Cube)
+
+        If OlapCube Is Nothing Then
+            Return Nothing
+        End If
+
+        If OlapCube.Members Is Nothing Then
+            Return Nothing
+        End If
+
+        If OlapCube.Members.Count <= 0 Then
+            Return Nothing
+        End If
+
+        CurrentPowerPanel = CType(GetActivePowerPanel(), IPowerPanel)
+
+        If CurrentPowerPanel Is Nothing Then
+            Return Nothing
+        End If
+
+        OlapSourceBuilder = Nothing
+
+        ' Unlike the edit path, the designer is built from the data source alone, with no existing
+        ' query.
+        PowerMDXDesigner = New PowerMDXDesigner(CurrentPowerPanel, DataSource)
+        Try
+            PowerMDXDesigner.Initialise()
+            PowerMDXDesigner.ShowDialog(Me)
+
+            If PowerMDXDesigner.IsApplied Then
+                ' The builder is read before the Finally block disposes the designer.
+                OlapSourceBuilder = CType(PowerMDXDesigner.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
+            End If
+        Finally
+            If PowerMDXDesigner IsNot Nothing Then
+                PowerMDXDesigner.Dispose()
+            End If
+        End Try
+
+        If OlapSourceBuilder Is Nothing Then
+            Return Nothing
+        End If
+
+        ' The selected data source is assigned after the designer closes, so the returned builder
+        ' always carries the source the user picked.
+        OlapSourceBuilder.DataSource = DataSource
+
+        Return OlapSourceBuilder
+
+    End Function
+
+#End Region
+
+
+End Class

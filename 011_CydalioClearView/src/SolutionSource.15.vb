@@ -1,0 +1,207 @@
+Imports Cydalio.ReportingServices
+Imports Cydalio.ReportingServices.Definition
+Imports Cydalio.ClearView.Common
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.ClearView.Editor
+Imports Cydalio.Olap.Client
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.ClearView.ColumnEditor
+Imports C1.C1Report
+Imports C1.C1Report.Design
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.Connection
+Imports System.ComponentModel
+Imports Cydalio.Win.Controls.Editors
+Imports Cydalio.Common.Constants
+Imports System.Runtime.CompilerServices
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.Win.OLAP.Parser
+Imports C1.C1Excel
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.Controls.CSharp
+
+Partial Public Class SolutionSource
+    Inherits TreeView
+    Implements ISuperToolTip, IColorSchema, ILicense
+
+#Region " Creation, Delete and Setup "
+
+    <MethodImpl(MethodImplOptions.NoInlining)> _
+    Friend Function GetPivotData() As Cydalio.Olap.Data.PivotData
+        Dim source As IBaseDocument = Nothing
+        Dim solutionDS As Cydalio.Solutions.DataSource = Nothing
+        Dim solution As Cydalio.Solutions.Solution = Nothing
+        Dim cube As Cydalio.Connectors.Olap.Cube = Nothing
+        Dim panel As IPowerPanel = Nothing
+        Dim txtQuery As String = Nothing
+        Dim pivotData As Cydalio.Olap.Data.PivotData = Nothing
+
+        If Me.Solutions Is Nothing Then Return Nothing
+
+        If Me.Solutions.Solutions.Count = 0 Then Return Nothing
+
+        solution = Nothing
+
+        ' The solution of the document bound to the tree comes first; without one, the first
+        ' loaded solution is used.
+        source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
+
+        If Not source Is Nothing AndAlso Not source.Solution Is Nothing Then
+            solution = CType(source.Solution, Cydalio.Solutions.Solution)
+        End If
+
+        If solution Is Nothing Then
+            solution = Me.Solutions.Solutions(0)
+        End If
+
+        If solution Is Nothing Then Return Nothing
+
+        If solution.DataSource Is Nothing Then Return Nothing
+
+        solutionDS = Nothing
+
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.SolutionSourceTreeView1.ImageList, "MSOLAP", Me.ColorSchema, Me)
+            dialog.License = Me.License
+            dialog.ShowDialog(Me)
+
+            ' Selected and DataSource are read inside the Using block, before the dialog is
+            ' disposed.
+            If dialog.Selected AndAlso Not dialog.DataSource Is Nothing Then
+                solutionDS = CType(dialog.DataSource, Cydalio.Solutions.DataSource)
+            End If
+        End Using
+
+        If solutionDS Is Nothing Then Return Nothing
+
+        ' The panel is checked only after the data source dialog, so the user can pick a
+        ' source and still get Nothing.
+        panel = CType(GetActivePanel(), IPowerPanel)
+
+        If panel Is Nothing Then Return Nothing
+
+        cube = CType(solutionDS.Connector, Cydalio.Connectors.Olap.Cube)
+
+        If cube Is Nothing Then Return Nothing
+
+        If cube.Cube Is Nothing Then Return Nothing
+
+        ' A connector with no cubes returns Nothing before the query editor opens.
+        If cube.Cube.Count <= 0 Then Return Nothing
+
+        txtQuery = String.Empty
+
+        Using mdxEditor As New PowerMDXEditor(panel, solutionDS)
+            ' Gives the MDX editor a way to save through OnSaveObject; the DAX editor below
+            ' gets no such delegate.
+            mdxEditor.SaveObject = New SaveObject(AddressOf Me.OnSaveObject)
+            mdxEditor.Initialize()
+
+            mdxEditor.ShowDialog(Me)
+
+            ' The query is read before the editor is disposed; a cancelled editor leaves it
+            ' empty.
+            If mdxEditor.Accepted Then
+                txtQuery = mdxEditor.MDXQuery
+            End If
+        End Using
+
+        ' A cancelled or blank query returns Nothing, so no PivotData is built or filled.
+        If String.IsNullOrEmpty(txtQuery) Then Return Nothing
+
+        pivotData = New Cydalio.Olap.Data.PivotData(cube, txtQuery, False)
+
+        pivotData.Fill(solutionDS)
+
+        Return pivotData
+
+    End Function
+
+
+    <MethodImpl(MethodImplOptions.NoInlining)> _
+    Friend Function GetDAXData() As Cydalio.Win.OLAP.DAXData
+        Dim source As IBaseDocument = Nothing
+        Dim solutionDS As Cydalio.Solutions.DataSource = Nothing
+        Dim solution As Cydalio.Solutions.Solution = Nothing
+        Dim cube As Cydalio.Connectors.Olap.Cube = Nothing
+        Dim panel As IPowerPanel = Nothing
+        Dim txtQuery As String = Nothing
+        Dim daxData As Cydalio.Win.OLAP.DAXData = Nothing
+
+        ' Unlike GetPivotData, the panel is checked first, so no dialog opens without an
+        ' active panel.
+        panel = CType(GetActivePanel(), IPowerPanel)
+
+        If panel Is Nothing Then Return Nothing
+
+        If Me.Solutions Is Nothing Then Return Nothing
+
+        If Me.Solutions.Solutions.Count = 0 Then Return Nothing
+
+        solution = Nothing
+
+        source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
+
+        If Not source Is Nothing AndAlso Not source.Solution Is Nothing Then
+            solution = CType(source.Solution, Cydalio.Solutions.Solution)
+        End If
+
+        If solution Is Nothing Then
+            solution = Me.Solutions.Solutions(0)
+        End If
+
+        If solution Is Nothing Then Return Nothing
+
+        If solution.DataSource Is Nothing Then Return Nothing
+
+        solutionDS = Nothing
+
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.SolutionSourceTreeView1.ImageList, "MSOLAP", Me.ColorSchema, Me)
+            dialog.License = Me.License
+            dialog.ShowDialog(Me)
+
+            If dialog.Selected AndAlso Not dialog.DataSource Is Nothing Then
+                solutionDS = CType(dialog.DataSource, Cydalio.Solutions.DataSource)
+            End If
+        End Using
+
+        If solutionDS Is Nothing Then Return Nothing
+
+        txtQuery = String.Empty
+
+        cube = CType(solutionDS.Connector, Cydalio.Connectors.Olap.Cube)
+
+        If cube Is Nothing Then Return Nothing
+
+        If cube.Cube Is Nothing Then Return Nothing
+
+        If cube.Cube.Count <= 0 Then Return Nothing
+
+        ' The query is read from MDXQuery here as well.
+        Using mdxEditor As New PowerDAXEditor(panel, solutionDS)
+            mdxEditor.Initialize()
+            mdxEditor.ShowDialog(Me)
+
+            If mdxEditor.Accepted Then
+                txtQuery = mdxEditor.MDXQuery
+            End If
+        End Using
+
+        If String.IsNullOrEmpty(txtQuery) Then Return Nothing
+
+        daxData = New Cydalio.Win.OLAP.DAXData()
+
+        ' Fill runs before Query is assigned, so it only has the chosen data source to work
+        ' with.
+        daxData.Fill(solutionDS)
+
+        daxData.Query = txtQuery
+
+        Return daxData
+    End Function
+
+
+#End Region
+
+End Class

@@ -1,0 +1,146 @@
+Imports C1.Win.C1FlexGrid
+Imports Cydalio.BIAnalysis.RankStability
+Imports Cydalio.Common.Constants
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Connection
+Imports Cydalio.Win.Controls
+Imports Cydalio.Win.OLAP
+Imports Cydalio.Win.OLAP.Source
+Imports Cydalio.Win.SQL
+
+Partial Public Class SolutionSource
+    Inherits TreeView
+    Implements Cydalio.Common.ISuperToolTip
+    Implements Cydalio.Common.IColorSchema
+    Implements Cydalio.Common.ILicense
+
+#Region "Providers"
+
+    ''' <summary>
+    ''' Returns Nothing if there are no solutions, no data sources, no source is picked, no
+    ''' panel is active or the query text is empty.
+    ''' </summary>
+    Friend Function GetSQLData() As Cydalio.Win.OLAP.SQLData
+        Dim d As SQLData = Nothing
+        If Me.Solutions Is Nothing Then Return Nothing
+        If Me.Solutions.Items.Count = 0 Then Return Nothing
+
+        Dim Solution As Solution = Nothing
+        Dim document As IBaseDocument = CType(Me.FormClient.Document, IBaseDocument)
+        If document IsNot Nothing AndAlso document.Solution IsNot Nothing Then
+            Solution = CType(document.Solution, Solution)
+        End If
+        ' Falls back to the first solution when the active document has none.
+        If Solution Is Nothing Then
+            Solution = Me.Solutions.Items(0)
+        End If
+
+        If Solution Is Nothing Then Return Nothing
+        If Solution.DataSources Is Nothing Then Return Nothing
+
+        Dim dataSource As DataSource = Nothing
+        ' The picker lists "MSSQL" sources only, and its choice is used only if accepted and
+        ' not Nothing.
+        Using dialog As New DialogSelectDataSource(CType(Solution.DataSources, DataSourceClient), Me.FormClient.ImageList, "MSSQL", Me.ColorSchemaName, Me)
+            dialog.Font = Me.Font
+            dialog.ShowDialog(Me)
+            If dialog.Accepted AndAlso dialog.DataSource IsNot Nothing Then
+                dataSource = CType(dialog.DataSource, DataSource)
+            End If
+        End Using
+
+        If dataSource Is Nothing Then Return Nothing
+
+        Dim panel As IPowerPanel = GetActivePanel()
+        If panel Is Nothing Then Return Nothing
+
+        Dim text As String = String.Empty
+        Dim caption As String = String.Empty
+        Using editor As New PowerSQLEditor(panel, dataSource)
+            editor.Initialize()
+            editor.ShowDialog(Me)
+            If editor.Accepted Then
+                text = editor.SQLText
+                caption = editor.Caption
+            End If
+        End Using
+
+        ' A cancelled editor leaves the text empty, so nothing is returned; an empty caption
+        ' is still kept.
+        If String.IsNullOrEmpty(text) Then Return Nothing
+
+        Dim sqlData As New SQLData
+        sqlData.DataSource = dataSource
+        sqlData.SQLText = text
+        sqlData.Caption = caption
+        d = sqlData
+
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Returns Nothing if there are no solutions, no data sources, no OLAP source is picked,
+    ''' the current cube has no measures, no panel is active or the designer is cancelled.
+    ''' </summary>
+    Friend Function GetRankTrendData() As RSData
+        Dim r As RSData = Nothing
+        If Me.Solutions Is Nothing Then Return Nothing
+        If Me.Solutions.Items.Count = 0 Then Return Nothing
+
+        Dim solution As Solution = Nothing
+        Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.FormClient.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
+        If document IsNot Nothing AndAlso document.Solution IsNot Nothing Then
+            solution = CType(document.Solution, Solution)
+        End If
+        If solution Is Nothing Then
+            solution = Me.Solutions.Items(0)
+        End If
+
+        If solution Is Nothing Then Return Nothing
+        If solution.DataSources Is Nothing Then Return Nothing
+
+        Dim dataSource As DataSource = Nothing
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSources, DataSourceClient), Me.FormClient.ImageList, "MSOLAP", Me.ColorSchemaName, Me)
+            dialog.Font = Me.Font
+            dialog.ShowDialog(Me)
+            If dialog.Accepted AndAlso dialog.DataSource IsNot Nothing Then
+                dataSource = CType(dialog.DataSource, DataSource)
+            End If
+        End Using
+
+        If dataSource Is Nothing Then Return Nothing
+
+        ' A rank analysis needs a current cube with at least one measure, so this is checked
+        ' before the designer opens.
+        Dim cubeList As Cydalio.Connectors.Olap.Cube = CType(dataSource.GetCurrentCube, Cydalio.Connectors.Olap.Cube)
+        If cubeList Is Nothing Then Return Nothing
+        If cubeList.Measures Is Nothing Then Return Nothing
+        If cubeList.Measures.Count <= 0 Then Return Nothing
+
+        Dim panel As IPowerPanel = GetActivePanel()
+        If panel Is Nothing Then Return Nothing
+
+        Dim data As RSData = Nothing
+        Dim owner As IPowerPanel = CType(Me.FormClient, IPowerPanel)
+        Using f As New DialogDesignRankAnalysis(owner, dataSource)
+            f.Initialize()
+            f.ShowDialog(Me)
+            If f.Accepted Then
+                data = CType(f.RSData, RSData)
+            End If
+        End Using
+
+        If data Is Nothing Then Return Nothing
+
+        ' The chosen source is set on the result after the designer closes, so the returned
+        ' definition always carries it.
+        data.DataSource = dataSource
+        r = data
+
+        Return r
+    End Function
+
+#End Region
+
+End Class

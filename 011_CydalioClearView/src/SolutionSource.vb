@@ -1,0 +1,164 @@
+Imports System.Windows.Forms
+Imports System.Drawing.Imaging
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+Imports SourceConstants = Cydalio.Win.OLAP.Source.ApplicationObjects.Constants
+
+Partial Public Class SolutionSource
+    Inherits TreeView
+    Implements ISuperToolTip
+    Implements IColorSchema
+    Implements ILicense
+
+#Region " Class Member Declarations "
+    Private WithEvents mvarSolutionClient As SolutionClient
+
+    Private mvarSelectedNode As TreeNode
+    Private PopupMenu As System.Windows.Forms.ContextMenuStrip
+    Private mvarPPCopyObject As PPCopyObject
+    Private mvarFindNode As TreeNode
+    Private mvarCaller As IPowerPanel
+#End Region
+
+#Region " Class Constructor "
+    ''' <summary>
+    ''' Constructor receives reference IPowerPanel object as parameter
+    ''' </summary>
+    ''' <param name="MyCaller"></param>
+    ''' <remarks></remarks>
+    Public Sub New(ByRef MyCaller As IPowerPanel)
+
+        mvarCaller = MyCaller
+
+        Me.BorderStyle = BorderStyle.None
+        Me.Font = New Font("Trebuchet MS", 8, FontStyle.Regular, GraphicsUnit.Point)
+
+        Me.ShowLineage = False
+
+        Call SetupNodeEventHandlers()
+
+        'Create Image List
+        Call SetupImageLists()
+
+        Me.LabelEdit = True
+
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Initialise Control Values associated with Control Settings
+    ''' </summary>
+    ''' <remarks></remarks>
+    Friend Sub InitialiseControlState()
+
+        ' This replaces the font set in the constructor with the one from the control
+        ' settings.
+        Me.Font = CControlSettings(Me).Font
+
+        ' The client is created here, not in the constructor. InitialiseSolutions reads
+        ' mvarSolutionClient.SolutionList, so it fails with a null reference if it runs before
+        ' this method.
+        mvarSolutionClient = New SolutionClient
+
+        ' PopupMenu stays Nothing until this method runs, so menu code must not run before it.
+        PopupMenu = New System.Windows.Forms.ContextMenuStrip()
+        Me.PopupMenu.Font = New System.Drawing.Font("Trebuchet MS", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
+
+        Call Me.PopulateSolutions()
+    End Sub
+
+    ''' <summary>
+    ''' Adjust Manager Control according to Selected Colour Schema
+    ''' </summary>
+    ''' <remarks></remarks>
+    Friend Sub AdjustColorSchema() Implements IColorSchema.AdjustColorSchema
+
+        ' Any scheme not listed here leaves the current colours unchanged. Both Black schemes
+        ' use a fixed mid-grey background.
+        Select Case ColorSchema(Me)
+            Case ColorSchemaEnum.Office2007Blue
+                Me.BackColor = Office2007Blue_BackColor
+                Me.ForeColor = Blue_ForeColor
+            Case ColorSchemaEnum.Office2007Silver
+                Me.ForeColor = Silver_ForeColor
+                Me.BackColor = Office2007Silver_BackColor
+            Case ColorSchemaEnum.Office2007Black
+                Me.BackColor = Color.FromArgb(128, 128, 128)
+                Me.ForeColor = Black_ForeColor
+            Case ColorSchemaEnum.Office2010Blue
+                Me.ForeColor = Blue_ForeColor
+                Me.BackColor = Office2010Blue_BackColor
+            Case ColorSchemaEnum.Office2010Silver
+                Me.ForeColor = Silver_ForeColor
+                Me.BackColor = Office2010Silver_BackColor
+            Case ColorSchemaEnum.Office2010Black
+                Me.BackColor = Color.FromArgb(128, 128, 128)
+                Me.ForeColor = Black_ForeColor
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' Draw Selected Node in Grey
+    ''' </summary>
+    ''' <remarks></remarks>
+    Protected Overridable Sub PaintSelectedNode()
+
+        If Not mvarSelectedNode Is Nothing Then
+            Dim HasFocus As Boolean = Me.Focused
+            ' Without focus, the highlight matches the scheme colour. With focus, it turns
+            ' grey. Nothing is painted until mvarSelectedNode is set.
+            If Not HasFocus Then
+                mvarSelectedNode.BackColor = Constants.GetColorSchema(ColorSchema(Me))
+            Else
+                mvarSelectedNode.BackColor = Color.Gray
+            End If
+        End If
+
+    End Sub
+
+    Private Sub InitialiseSolutions()
+        Dim mySolution As Solution
+        Dim NewNode As TreeNode
+
+        ' Clearing first means a repeat call rebuilds the tree instead of adding duplicate
+        ' nodes.
+        Nodes.Clear()
+
+        If Not mvarSolutionClient.SolutionList Is Nothing Then
+            Dim myEnum As System.Collections.Generic.List(Of Solution).Enumerator
+            ' The Nothing check covers only null. The cast throws InvalidCastException if
+            ' SolutionList is not a List(Of Solution).
+            myEnum = CType(mvarSolutionClient.SolutionList, System.Collections.Generic.List(Of Solution)).GetEnumerator
+
+            ' Small lists open expanded. For example, 2 solutions are expanded and 3 stay
+            ' collapsed. An empty list adds no nodes.
+            Dim ExpandDefault As Boolean = (mvarSolutionClient.SolutionList.Count <= 2)
+
+            Do While myEnum.MoveNext
+
+                mySolution = CType(myEnum.Current, Solution)
+
+                NewNode = Nodes.Add(mySolution.Key)
+
+                Call SetupSolutionObjectHandler(mySolution, NewNode)
+
+                NewNode.ToolTipText = mySolution.Full_Name
+
+                If ExpandDefault Then
+                    NewNode.ExpandAll()
+                End If
+
+                NewNode.StateImageIndex = 23
+
+                If ExpandDefault Then
+                    NewNode.SelectedImageIndex = 23
+                End If
+
+            Loop
+
+        End If
+
+    End Sub
+End Class
