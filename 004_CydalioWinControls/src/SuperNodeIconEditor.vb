@@ -1,13 +1,11 @@
 Imports System.ComponentModel
 Imports System.Drawing.Design
 
-Namespace BIAnalysis.Segmentation
-
     ''' <summary>
     ''' Paints an integer icon index as the matching image from the node's ImageList, using the
     ''' standard Image editor.
     ''' </summary>
-    Friend Class SuperNodeIconEditor
+    Public Class SuperNodeIconEditor
         Inherits UITypeEditor
 
         Private mvarImageEditor As Object
@@ -56,14 +54,13 @@ Namespace BIAnalysis.Segmentation
         End Sub
 
         ''' <summary>
-        ''' The instance must be a SegmentationNode, or the cast throws. Later PaintValue calls
-        ''' reuse this list.
+        ''' The instance must have an ImageList (a SegmentationNode or a StartPageNode). Later
+        ''' PaintValue calls reuse this list.
         ''' </summary>
         Public Overrides Function GetEditStyle(ByVal MyContext As System.ComponentModel.ITypeDescriptorContext) As System.Drawing.Design.UITypeEditorEditStyle
             ' Keep the node's ImageList.
-            mvarImageList = CType(MyContext.Instance, SegmentationNode).ImageList
+            mvarImageList = MyContext.Instance.ImageList
 
             Return CType(mvarImageEditor, UITypeEditor).GetEditStyle(MyContext)
         End Function
     End Class
-End Namespace
