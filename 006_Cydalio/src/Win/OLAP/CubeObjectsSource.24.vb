@@ -107,10 +107,9 @@ Namespace Win.OLAP
                 If Not MyNode Is Nothing Then
 
                     Me.SelectedNode = MyNode
-                    ' Every node is cast to TreeNodeSource; any other node type throws, the empty
-                    ' Catch swallows it, and no menu appears.
-                    If TypeOf CType(MyNode, TreeNodeSource).MySource Is Level Then
-                        Dim myLevel As Cydalio.Connectors.Olap.Level = CType(MyNode, TreeNodeSource).MySource
+                    ' A node holds its cube object in Tag; the level items are set only for a level.
+                    If TypeOf MyNode.Tag Is Level Then
+                        Dim myLevel As Cydalio.Connectors.Olap.Level = MyNode.Tag
 
                         If p.IsItemPresent(myLevel.Hierarchy) Then
                             Me.ContextMenuStrip.Items(0).Visible = True
@@ -150,7 +149,7 @@ Namespace Win.OLAP
                 Dim myLevel As Level, myHierarchy As Hierarchy
                 ' Relies on PrepareContextMenu having selected a node that holds a Level;
                 ' otherwise the cast fails and nothing happens.
-                myLevel = CType(SelectedNode, TreeNodeSource).MySource
+                myLevel = SelectedNode.Tag
 
                 If Not p.IsItemPresent(myLevel.Hierarchy) Then
                     MessageBox.Show("Please specify proper axis", Application.ProductName)

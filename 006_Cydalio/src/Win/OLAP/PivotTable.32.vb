@@ -121,7 +121,7 @@ Partial Public MustInherit Class PivotTable
             MySpacklineInfo = CType(Me.SparklineInfos.Item(MyPosition, MyKey), SparklineInfo)
             If MySpacklineInfo Is Nothing Then
                 MySpacklineInfo = New SparklineInfo()
-                MySpacklineInfo.Key = MyKey
+                MySpacklineInfo.UniqueName = MyKey
                 MySpacklineInfo.Position = MyPosition
                 Me.SparklineInfos.Add(MySpacklineInfo)
             End If

@@ -105,7 +105,7 @@ Implements ISparklineInfo.SparklineGraph
                 Dim MyNull As Boolean = MySparkline Is Nothing
                 If MyNull Then
                     MySparkline = New SparklineInfo()
-                    MySparkline.Key = MyKey
+                    MySparkline.UniqueName = MyKey
                     ' Only the position settings are applied here; no chart type is set, unlike
                     ' the four fixed charts built by SparklineInfo.
                     SetSparklineProperties(MySparkline, MyPosition)
@@ -121,7 +121,7 @@ Implements ISparklineInfo.SparklineGraph
                 Dim MyNull As Boolean = MySparkline Is Nothing
                 If MyNull Then
                     MySparkline = New SparklineInfo()
-                    MySparkline.Key = MyPosition.ToString()
+                    MySparkline.UniqueName = MyPosition.ToString()
                     SetSparklineProperties(MySparkline, MyPosition)
                     Me.SparklineInfos.Add(MySparkline)
                 End If

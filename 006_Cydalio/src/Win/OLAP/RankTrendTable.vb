@@ -25,7 +25,8 @@ Namespace Win.OLAP
             ILicense, _
             ISuperToolTip, _
             IPivotTableStyle, _
-            ILocalization
+            ILocalization, _
+            ILookupPivot
 
 #Region " Protected Variables "
 
@@ -181,7 +182,7 @@ Namespace Win.OLAP
 
         Private mvarPivotHistories As PivotHistories
 
-        Public ReadOnly Property PivotHistories() As Cydalio.Olap.Data.PivotHistories Implements IPivotHistory.PivotHistories
+        Public ReadOnly Property PivotHistories() As Cydalio.Olap.Data.PivotHistories Implements IQueryHistory.PivotHistories
             Get
                 ' Created on first access. The history starts empty, which keeps every Move*
                 ' property False.
@@ -200,7 +201,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements IPivotHistory.IsMoveFirstEnabled
+        Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements IQueryHistory.IsMoveFirstEnabled
             Get
                 ' Navigation is 1-based: with 3 entries, index 1 disables First and Previous, and
                 ' index 3 disables Next and Last. A single entry disables all four.
@@ -208,20 +209,20 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements IPivotHistory.IsMovePreviousEnabled
+        Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements IQueryHistory.IsMovePreviousEnabled
             Get
                 Return (mvarCurrentHistoryIndex > 1 AndAlso Me.PivotHistories.Count > 1)
             End Get
         End Property
 
-        Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements IPivotHistory.IsMoveNextEnabled
+        Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements IQueryHistory.IsMoveNextEnabled
             Get
                 ' At index 0 with two or more entries, Next and Last are already enabled.
                 Return (mvarCurrentHistoryIndex < Me.PivotHistories.Count AndAlso Me.PivotHistories.Count > 1)
             End Get
         End Property
 
-        Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements IPivotHistory.IsMoveLastEnabled
+        Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements IQueryHistory.IsMoveLastEnabled
             Get
                 Return (mvarCurrentHistoryIndex < Me.PivotHistories.Count AndAlso Me.PivotHistories.Count > 1)
             End Get
