@@ -1,3 +1,4 @@
+Namespace Global.Cydalio.Solutions
 Public Enum PanelDirection
     ''' <summary>
     ''' Horizontal = 0 is the default when no direction is set.
@@ -5,3 +6,4 @@ Public Enum PanelDirection
     Horizontal
     Vertical
 End Enum
+End Namespace
