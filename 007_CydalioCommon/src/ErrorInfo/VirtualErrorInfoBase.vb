@@ -71,6 +71,7 @@ Namespace ErrorInfo
         Public MustOverride Function ToText(ByVal LogTarget As ErrorLogTargetEnum) As String Implements IErrorInfoBase.ToText
         Public MustOverride Function ToXML() As String Implements IErrorInfoBase.ToXML
         Public MustOverride Function ToStructure() As IErrorInfoBase Implements IErrorInfoBase.ToStructure
+        Protected MustOverride Sub Update()
 #End Region
 
 #Region " Constructor "

@@ -147,7 +147,7 @@ Public Class Helper
         End If
     End Function
 
-    Public Shared Function GetServiceInstances(ByVal ServerInfo As Cydalio.Common.Device.ServerInfo, ByVal PrimaryNetworkServiceFilter As Cydalio.Common.Device.NetworkServiceFilter, ByVal SecondaryNetworkServiceFilter As Cydalio.Common.Device.NetworkServiceFilter) As Collection
+    Public Shared Function GetServiceInstances(ByVal ServerInfo As Cydalio.Common.Network.ServerInfo, ByVal PrimaryNetworkServiceFilter As Cydalio.Common.Network.NetworkServiceFilter, ByVal SecondaryNetworkServiceFilter As Cydalio.Common.Network.NetworkServiceFilter) As Collection
         Dim ServiceController() As ServiceProcess.ServiceController
         Dim Index As Integer
         Dim Instances As Collection

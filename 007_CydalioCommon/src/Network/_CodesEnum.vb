@@ -131,6 +131,27 @@ Public Enum PlatformTypeEnum
    ''<summary>PLATFORM_ID_VMS</summary>
    PLATFORM_ID_VMS = 700
 End Enum
+''' <summary>
+''' How a network resource is shown (the dwDisplayType of a NETRESOURCE).
+''' </summary>
+Public Enum ResourceDisplayTypeEnum
+   RESOURCEDISPLAYTYPE_GENERIC = &H0
+   RESOURCEDISPLAYTYPE_DOMAIN = &H1
+   RESOURCEDISPLAYTYPE_SERVER = &H2
+   RESOURCEDISPLAYTYPE_SHARE = &H3
+   RESOURCEDISPLAYTYPE_FILE = &H4
+   RESOURCEDISPLAYTYPE_GROUP = &H5
+   RESOURCEDISPLAYTYPE_NETWORK = &H6
+   RESOURCEDISPLAYTYPE_ROOT = &H7
+End Enum
+
+''' <summary>
+''' Server types that NetServerEnum lists.
+''' </summary>
+Public Enum ServerTypeEnum
+   SV_TYPE_DOMAIN_ENUM = &H80000000
+   SV_TYPE_ALL = &HFFFFFFFF
+End Enum
 #End Region
 
 End Namespace

@@ -1,4 +1,4 @@
-Namespace Math.Statistics
+Namespace Math.Statistics.Distributions
 ''' <summary>
 ''' Contract every concrete distribution must fill in: all members are MustOverride, so a derived
 ''' class has to supply every property and function, even where a value such as Skew or Kurtosis is
