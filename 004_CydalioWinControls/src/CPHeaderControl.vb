@@ -315,6 +315,34 @@ Imports C1.Win.C1SuperTooltip
 
 #Region "Drawing"
 
+    ''' <summary>
+    ''' Lays the control out: the headers one under the other at the top, each as high as its font
+    ''' needs (none while ShowHeaders is off), the panel area below them, and inside that area,
+    ''' less the control offsets, the panel rectangle that the hosted controls fill.
+    ''' </summary>
+    Protected Friend Overridable Sub Recalculate()
+        Dim MyBorder As Integer = If(mvarDrawBorder, 1, 0)
+        Dim MyWidth As Integer = Math.Max(0, Me.Width - 2 * MyBorder)
+        Dim MyTop As Integer = MyBorder
+
+        If mvarCPHeaders IsNot Nothing Then
+            For Each MyCPHeader As CPHeader In mvarCPHeaders
+                If mvarShowHeaders Then
+                    MyCPHeader.DrawBounds = New Rectangle(MyBorder, MyTop, MyWidth, MyCPHeader.Font.Height + 8)
+                    MyTop += MyCPHeader.DrawBounds.Height
+                Else
+                    MyCPHeader.DrawBounds = Rectangle.Empty
+                End If
+            Next
+        End If
+
+        mvarPanelHeadersRect = New Rectangle(MyBorder, MyBorder, MyWidth, MyTop - MyBorder)
+        mvarPanelAreaRect = New Rectangle(MyBorder, MyTop, MyWidth, Math.Max(0, Me.Height - MyTop - MyBorder))
+        mvarPanelRect = New Rectangle(mvarPanelAreaRect.X + mvarControlLeftOffset, mvarPanelAreaRect.Y + mvarControlTopOffset, _
+            Math.Max(0, mvarPanelAreaRect.Width - mvarControlLeftOffset - mvarControlRightOffset), _
+            Math.Max(0, mvarPanelAreaRect.Height - mvarControlTopOffset - mvarControlBottomOffset))
+    End Sub
+
     Protected Overridable Sub DoPaint(ByVal MyPaintEventArgs As PaintEventArgs)
 
         Dim MyBackBrush As SolidBrush

@@ -243,7 +243,7 @@ Public Class CPPanel
         End Set
     End Property
     <DefaultValue(GetType(System.Int32), "-1")> _
-    <Editor(GetType(CPPanelIconEditor), GetType(System.Drawing.Design.UITypeEditor)), _
+    <Editor(GetType(SuperNodeIconEditor), GetType(System.Drawing.Design.UITypeEditor)), _
     TypeConverterAttribute(GetType(ImageIndexConverter))> _
     Public Overridable Property ImageIndex() As Integer
         Get

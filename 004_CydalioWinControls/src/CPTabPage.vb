@@ -84,7 +84,7 @@ Public Class CPTabPage
 		End Set
 	End Property
 
-	<Editor(GetType(TabPageIconEditor), GetType(UITypeEditor)), DefaultValue(-1), TypeConverter(GetType(ImageIndexConverter))> _
+	<Editor(GetType(SuperNodeIconEditor), GetType(UITypeEditor)), DefaultValue(-1), TypeConverter(GetType(ImageIndexConverter))> _
 	Public Overrides Property ImageIndex() As Integer
 		Get
 			Return mvarImageIndex

@@ -60,7 +60,7 @@ Public Class CydalioLabel
     ''' <summary>
     ''' A scheme value not listed below leaves ForeColor and BackColor unchanged.
     ''' </summary>
-    Public Sub AdjustColorSchema() Implements Common.IColorSchema.AdjustColorSchema
+    Public Sub AdjustColorSchema()
 
         'Adjusts BackColor and ForeColor of this control according to current color schema
 

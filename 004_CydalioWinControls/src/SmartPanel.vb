@@ -20,7 +20,7 @@ Partial Public Class SmartPanel
         mvarSmartPanelViewer = MySmartPanelViewer
      End Sub
      Private mvarSmartPanelViewer As SmartPanelViewer
-     <ComponentModel.Browsable(False)> _
+     <System.ComponentModel.Browsable(False)> _
      Public Property SmartPanelViewer() As SmartPanelViewer
         Get
            Return mvarSmartPanelViewer
@@ -32,7 +32,7 @@ Partial Public Class SmartPanel
 #End Region
 
      Private mvarPanelPercent As Decimal
-     <ComponentModel.Browsable(False)> _
+     <System.ComponentModel.Browsable(False)> _
      Public Property PanelPercent() As Decimal
         Get
            Return mvarPanelPercent
@@ -43,7 +43,7 @@ Partial Public Class SmartPanel
      End Property
 
      Private mvarLag As Integer
-     <ComponentModel.Browsable(False)> _
+     <System.ComponentModel.Browsable(False)> _
      Public Property Lag() As Integer
         Get
            Return mvarLag

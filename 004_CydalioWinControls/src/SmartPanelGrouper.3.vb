@@ -227,15 +227,6 @@ Partial Public Class SmartPanelGrouper
             End If
         End Set
     End Property
-    ''' <summary>Gets or sets the color to be used for drawing the border</summary>
-    ''' <value>System.Drawing.Color</value>
-    Public Property DrawBorderColor() As Color Implements IDrawBorder.DrawBorderColor
-        Get
-            Return Me.mvarDrawBorderColor
-        End Get
-        Set(ByVal Value As Color)
-        End Set
-    End Property
 #End Region
 #End Region
 End Class

@@ -19,6 +19,10 @@ Public Class SmartPanelSplitter
     Dim mvarUniqueId As String = GetGUID(False, True)
 #End Region
 
+    Public Sub New(ByVal MySize As Integer, ByVal MyResizeSource As IResizeSource)
+        MyBase.New(MySize, MyResizeSource)
+    End Sub
+
 #Region "Public Properties"
     ''' <summary>
     ''' Gets a unique identifier for a control.

@@ -231,7 +231,7 @@ Partial Public Class SmartPanelViewer
     Public Sub SetDelta(ByVal MyBeforePane As SmartPanel, _
                   ByVal MyAfterPane As SmartPanel, _
                   ByVal MySuperResizeBar As ResizeBar, _
-                  ByVal MyVector As Integer) Implements IResizeSource.SetDelta
+                  ByVal MyVector As Integer)
 
         If MyBeforePane Is Nothing Then
             Exit Sub

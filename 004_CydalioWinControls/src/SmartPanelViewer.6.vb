@@ -16,8 +16,9 @@ Imports Cydalio.Common.Strings
 Partial Public Class SmartPanelViewer
     Inherits Control
     Implements IControlOffset, IDrawBorder, ISupportInitialize, IResizeSource, Common.ILicense, Common.ISuperToolTip, Common.IColorSchema
+    Implements IMouseManager
 
-    Friend Overridable Sub DoMouseLeave(ByVal e As EventArgs)
+    Friend Overridable Sub DoMouseLeave(ByVal e As EventArgs) Implements IMouseManager.DoMouseLeave
 
     End Sub
 

@@ -32,7 +32,7 @@ Partial Public Class StartPage
 	''' change shows on the next read. SystemColors entries also follow the Windows colour
 	''' settings.
 	''' </summary>
-	Public ReadOnly Property RootBackColor2() As Color Implements IColorSchema.RootBackColor2
+	Public ReadOnly Property RootBackColor2() As Color
 		Get
 			Select Case Me.ColorSchema
 				' Custom returns the same fixed colours as Classic. None of these properties
@@ -54,7 +54,7 @@ Partial Public Class StartPage
 		End Get
 	End Property 'RootBackColor2
 
-	Public ReadOnly Property RootBorderColor() As Color Implements IColorSchema.RootBorderColor
+	Public ReadOnly Property RootBorderColor() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -69,7 +69,7 @@ Partial Public Class StartPage
 		End Get
 	End Property 'RootBorderColor
 
-	Public ReadOnly Property RootForeColor() As Color Implements IColorSchema.RootForeColor
+	Public ReadOnly Property RootForeColor() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -88,7 +88,7 @@ Partial Public Class StartPage
 
 #Region " Node Properties "
 
-	Public ReadOnly Property NodeBackColor1() As Color Implements IColorSchema.NodeBackColor1
+	Public ReadOnly Property NodeBackColor1() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -103,7 +103,7 @@ Partial Public Class StartPage
 		End Get
 	End Property 'NodeBackColor1
 
-	Public ReadOnly Property NodeBackColor2() As Color Implements IColorSchema.NodeBackColor2
+	Public ReadOnly Property NodeBackColor2() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -122,7 +122,7 @@ Partial Public Class StartPage
 	''' In every scheme this returns the same colour as NodeBackColor2. Change both together, or
 	''' the border will differ from the node background.
 	''' </summary>
-	Public ReadOnly Property NodeBorderColor() As Color Implements IColorSchema.NodeBorderColor
+	Public ReadOnly Property NodeBorderColor() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -138,7 +138,7 @@ Partial Public Class StartPage
 	End Property 'NodeBorderColor
 
 
-	Public ReadOnly Property NodeForeColor() As Color Implements IColorSchema.NodeForeColor
+	Public ReadOnly Property NodeForeColor() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -153,7 +153,7 @@ Partial Public Class StartPage
 		End Get
 	End Property 'NodeForeColor
 
-	Public ReadOnly Property ShadowColor1() As Color Implements IColorSchema.ShadowColor1
+	Public ReadOnly Property ShadowColor1() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom
@@ -168,7 +168,7 @@ Partial Public Class StartPage
 		End Get
 	End Property 'ShadowColor1
 
-	Public ReadOnly Property ShadowColor2() As Color Implements IColorSchema.ShadowColor2
+	Public ReadOnly Property ShadowColor2() As Color
 		Get
 			Select Case Me.ColorSchema
 				Case ColorSchemaEnum.Classic, ColorSchemaEnum.Custom

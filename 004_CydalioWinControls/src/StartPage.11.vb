@@ -19,6 +19,11 @@ Partial Public Class StartPage
 
 #Region "Events"
     Public Delegate Sub SuperNodeClickEventHandler(ByVal MySender As Object, ByVal e As NodeClickEventArgs)
+    Public Delegate Sub SuperNodeMouseDownEventHandler(ByVal MySender As Object, ByVal e As NodeMouseEventArgs)
+    Public Delegate Sub SuperNodeMouseUpEventHandler(ByVal MySender As Object, ByVal e As NodeMouseEventArgs)
+    Public Delegate Sub SuperNodeMouseMoveEventHandler(ByVal MySender As Object, ByVal e As NodeMouseEventArgs)
+    Public Delegate Sub SuperNodeDragOverEventHandler(ByVal MySender As Object, ByVal e As NodeDragEventArgs)
+    Public Delegate Sub SuperNodeDragDropEventHandler(ByVal MySender As Object, ByVal e As NodeDragEventArgs)
 
 #End Region
 

@@ -1,5 +1,3 @@
-Public Delegate Sub LevelCollectionClear()
-Public Delegate Sub LevelCollectionChange(MyIndex As Integer, MyLevel As StartPageLevel)
 Public Class StartPageLevels
     Inherits CollectionBase
 
