@@ -20,6 +20,12 @@ Public Class PivotGraph3DAxis
         mvarPivotGraph3DMajorGrid = Nothing
         mvarPivotGraph3DSetting = MyPivotGraphSetting
     End Sub
+
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
 #End Region
 
 #Region "  Public Functions  "

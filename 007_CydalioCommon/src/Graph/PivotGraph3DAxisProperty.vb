@@ -57,6 +57,12 @@ Namespace Graph
             Me.mvarPivotGraphSetting = MyPivotGraphSetting
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument(MyValue)
+        End Sub
+
         ''' <summary>
         ''' Copies the fifteen settings only. The clone is bound to the setting passed in, and it
         ''' carries no XML root or CDATA link from this instance.

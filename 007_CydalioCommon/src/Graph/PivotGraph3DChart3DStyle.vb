@@ -26,6 +26,12 @@ Public Class PivotGraph3DChart3DStyle
         mvarPivotGraphSetting = MyPivotGraphSetting
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument(MyValue)
+    End Sub
+
     ''' <summary>
     ''' Copies only the eight style values. The XML element and CDATA fields stay unset, so the copy
     ''' is not bound to the source's node.

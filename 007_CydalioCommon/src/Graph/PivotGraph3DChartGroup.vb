@@ -48,6 +48,12 @@ Namespace Graph
             mvarDropLines = False
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument(MyValue)
+        End Sub
+
         ''' <summary>
         ''' Copies every option onto a new instance tied to MyPivotGraphSetting. mvarItemRoot and
         ''' the CDATA link are not copied, so the clone is not bound to any XML node.

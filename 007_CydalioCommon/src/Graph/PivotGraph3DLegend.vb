@@ -125,6 +125,12 @@ Namespace Graph
       mvarPivotGraphSetting = MyPivotGraphSetting
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument(MyValue)
+    End Sub
+
     ''' <summary>
     ''' Copies only the five settings; the copy is bound to the given chart setting and gets no XML
     ''' element or CDATA section.

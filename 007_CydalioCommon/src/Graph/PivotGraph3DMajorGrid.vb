@@ -43,6 +43,12 @@ Namespace Graph
 
 		End Sub
 
+		Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+			Me.New(MyPivotGraphSetting)
+			mvarItemRoot = MyItemRoot
+			InitialiseDocument(MyValue)
+		End Sub
+
 #End Region
 
 #Region "	Copy / Clone "

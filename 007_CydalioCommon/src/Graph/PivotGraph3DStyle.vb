@@ -80,6 +80,12 @@ Namespace Graph
             Me.mvarPivotGraphSetting = MyPivotGraphSetting
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument(MyValue)
+        End Sub
+
         ''' <summary>
         ''' Copies every style field into a new instance bound to the given setting rather than this
         ''' one's. Font is a reference type, so the copy shares the same Font object with this

@@ -24,6 +24,12 @@ Namespace Graph
             mvarPivotGraphSetting = MyPivotGraphSetting
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument(MyValue)
+        End Sub
+
         Public Function Clone(ByRef MyPivotGraphSetting As PivotGraph3DSetting) As PivotGraph3DTitle
             ' Only the three values are copied. The new title belongs to the given setting and
             ' gets no XML node.

@@ -54,6 +54,12 @@ Public Class PivotGraph3DView
         mvarPivotGraphSetting = MyPivotGraphSetting
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraph3DSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument(MyValue)
+    End Sub
+
     Public Function Clone(ByRef MyPivotGraphSetting As PivotGraph3DSetting) As PivotGraph3DView
         Dim lReturn As New PivotGraph3DView(MyPivotGraphSetting)
         lReturn.mvarTextRotation = mvarTextRotation

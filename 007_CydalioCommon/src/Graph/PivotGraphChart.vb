@@ -38,6 +38,12 @@ Public Class PivotGraphChart
 
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
+
 
     Friend Function Clone(ByRef MyPivotGraphSetting As PivotGraphSetting) As PivotGraphChart
 

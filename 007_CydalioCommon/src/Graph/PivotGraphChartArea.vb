@@ -26,6 +26,12 @@ Public Class PivotGraphChartArea
         mvarPivotGraphChartAreaAxisY = Nothing
 
     End Sub
+
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
     ''' <summary>
     ''' Copies are built against the given setting, and each axis gets the new chart area as its
     ''' owner. Y2 is not copied, so the copy builds a fresh default Y2 on first access.

@@ -43,6 +43,12 @@ Public Class PivotGraphChartAreaAxis
 
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphChartArea As PivotGraphChartArea, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphChartArea)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
+
     ''' <summary>
     ''' Gives a new axis under the given chart area with the same settings. The new axis's
     ''' constructor runs first, then its private fields are set directly, so the setters' change

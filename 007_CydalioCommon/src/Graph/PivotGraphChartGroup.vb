@@ -29,6 +29,12 @@ Public Class PivotGraphChartGroup
 
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphChart As PivotGraphChart, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphChart)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
+
     Public Function Clone(ByRef MyPivotGraphChart As PivotGraphChart) As PivotGraphChartGroup
 
         Dim mvarPivotGraphChartGroupClone As PivotGraphChartGroup

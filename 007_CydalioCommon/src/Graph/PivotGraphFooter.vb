@@ -17,6 +17,12 @@ Public Class PivotGraphFooter
 		mvarPivotGraphTitle = Nothing
 	End Sub
 
+	Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+		Me.New(MyPivotGraphSetting)
+		mvarItemRoot = MyItemRoot
+		InitialiseDocument()
+	End Sub
+
 	Public Function Clone(ByRef MyPivotGraphSetting As PivotGraphSetting) As PivotGraphFooter
 		Dim defaultPivotGraphFooter As New PivotGraphFooter(MyPivotGraphSetting)
 		With defaultPivotGraphFooter

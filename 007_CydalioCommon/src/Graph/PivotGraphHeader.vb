@@ -23,6 +23,12 @@ Namespace Graph
 
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
+
         ''' <summary>
         ''' The new header runs its own constructor against the new settings, then gets its style
         ''' and title replaced by copies bound to those settings. Reading through the properties

@@ -18,6 +18,12 @@ Namespace Graph
             mvarPivotGraphStyle = Nothing
             mvarPivotGraphLegendProperty = Nothing
         End Sub
+
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
 #End Region
 
 #Region " Public Function "

@@ -33,6 +33,12 @@ Namespace Graph
             mvarCPGraph2DLegend = MyPivotGraphLegend
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphLegend As PivotGraphLegend, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphLegend)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
+
         ''' <summary>
         ''' Only the four settings are copied. The clone belongs to the legend passed in, and any
         ''' XML node or CDATA section held by this object is not copied.

@@ -36,6 +36,12 @@ Public Class PivotGraphPlotArea
 
     End Sub
 
+    Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyPivotGraphSetting)
+        mvarItemRoot = MyItemRoot
+        InitialiseDocument()
+    End Sub
+
     ''' <summary>
     ''' Copies all five parts into a new instance tied to MyPivotGraphSetting. The parts are read
     ''' through the properties, so any part not yet created is first created with defaults on this

@@ -320,5 +320,11 @@ Namespace Graph
             mvarIs100Percent = False
             mvarPivotGraphPlotArea = MyPivotGraphPlotArea
         End Sub
+
+        Public Sub New(ByRef MyPivotGraphPlotArea As PivotGraphPlotArea, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphPlotArea)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
     End Class
 End Namespace

@@ -69,6 +69,12 @@ Public Class PivotGraphPlotAreaFillStyle
 		End Try
 	End Sub
 
+	Public Sub New(ByRef MyPivotGraphPlotArea As PivotGraphPlotArea, ByVal MyItemRoot As System.Xml.XmlElement)
+		Me.New(MyPivotGraphPlotArea)
+		mvarItemRoot = MyItemRoot
+		InitialiseDocument()
+	End Sub
+
 	Public Function Clone(ByRef MyPivotGraphPlotArea As PivotGraphPlotArea) As PivotGraphPlotAreaFillStyle
 		' The copy belongs to the plot area passed in, not to this one.
 		Dim MyClone As New PivotGraphPlotAreaFillStyle(MyPivotGraphPlotArea)

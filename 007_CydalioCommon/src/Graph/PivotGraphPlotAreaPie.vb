@@ -35,6 +35,12 @@ Namespace Graph
             Me.InitialiseDocument()
 
         End Sub
+
+        Public Sub New(ByRef MyPivotGraphPlotArea As PivotGraphPlotArea, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphPlotArea)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
 #End Region
 
 #Region " Class Method Declarations "

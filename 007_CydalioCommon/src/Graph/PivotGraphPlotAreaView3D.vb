@@ -45,6 +45,12 @@ Namespace Graph
 
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphPlotArea As PivotGraphPlotArea, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphPlotArea)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
+
         ''' <summary>
         ''' Copies only the five settings. The copy belongs to the plot area passed in, not to this
         ''' one's.

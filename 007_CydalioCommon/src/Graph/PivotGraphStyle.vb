@@ -47,6 +47,12 @@ Namespace Graph
 
         End Sub
 
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement, Optional ByVal MyValue As String = "")
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument(MyValue)
+        End Sub
+
         Public Function Clone(ByRef MyPivotGraphSetting As PivotGraphSetting) As PivotGraphStyle
 
             ''Create object

@@ -29,6 +29,12 @@ Namespace Graph
             mvarPivotGraphSetting = MyPivotGraphSetting
             mvarMdxCommandCData = Nothing
         End Sub
+
+        Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+            Me.New(MyPivotGraphSetting)
+            mvarItemRoot = MyItemRoot
+            InitialiseDocument()
+        End Sub
         ''' <summary>
         ''' Copies only the three values into a new title owned by the given settings, and the CDATA
         ''' section stays with this instance. Fields are set directly so the copy does not trigger a

@@ -55,6 +55,12 @@ Namespace Graph
 			' returns.
 			mvarCPGraph2DSetting = MyPivotGraphSetting
 		End Sub
+
+		Public Sub New(ByRef MyPivotGraphSetting As PivotGraphSetting, ByVal MyItemRoot As System.Xml.XmlElement)
+			Me.New(MyPivotGraphSetting)
+			mvarItemRoot = MyItemRoot
+			InitialiseDocument()
+		End Sub
 		''' <summary>
 		''' Copies all seventeen effect values, but attaches the copy to the given setting, not to
 		''' this one's. The XML element and CDATA fields are not copied, so the copy starts with

@@ -17,6 +17,11 @@ Namespace Math.Statistics.Distributions
     ''' <seealso href="http://en.wikipedia.org/wiki/Chi_distribution">Wikipedia, The Free Encyclopedia. Chi distribution. Available on: http://en.wikipedia.org/wiki/Chi_distribution</seealso>
     Public Class Chi
         Inherits DistributionBase
+        Public Sub New(ByVal Location As Double, ByVal Scale As Double, ByVal Shape As Double)
+            Me.Location = Location
+            Me.Scale = Scale
+            Me.Shape = Shape
+        End Sub
         Public Property Location As Double
             Get
                 Return mvarLocation

@@ -11,6 +11,14 @@ Namespace Math.Statistics.Distributions
         Private mvarLocation As Double
         Private mvarScale As Double
 
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal Location As Double, ByVal Scale As Double)
+            Me.Location = Location
+            Me.Scale = Scale
+        End Sub
+
         'N(x;mu,sigma)=(1/sqrt(2*pi*sigma^2))*exp(-(0.5/sigma^2)*(x-mu)^2)
         '-inf<x<+inf
 
