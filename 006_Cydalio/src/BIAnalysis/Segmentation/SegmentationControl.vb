@@ -203,6 +203,8 @@ Partial Public MustInherit Class SegmentationControl
 #End Region
 
 #Region "Events"
+    Public Delegate Sub SuperNodeMouseDownEventHandler(ByVal MySender As Object, ByVal e As SuperNodeMouseEventArgs)
+    Public Delegate Sub SuperNodeMouseUpEventHandler(ByVal MySender As Object, ByVal e As SuperNodeMouseEventArgs)
     Public Event SuperNodeMouseDown As SuperNodeMouseDownEventHandler
 
     Public Event SuperNodeMouseUp As SuperNodeMouseUpEventHandler

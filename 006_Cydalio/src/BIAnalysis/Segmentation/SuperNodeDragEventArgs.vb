@@ -6,6 +6,17 @@ Namespace BIAnalysis.Segmentation
 Partial Public Class SuperNodeDragEventArgs
     Inherits System.Windows.Forms.DragEventArgs
 
+    Private mvarSuperNode As SegmentationNode
+    Private mvarBounds As Rectangle
+    Private mvarPoint As Point
+
+    Public Sub New(ByVal e As System.Windows.Forms.DragEventArgs, ByVal node As SegmentationNode, ByVal nodeBounds As Rectangle, ByVal nodePoint As Point)
+        MyBase.New(e.Data, e.KeyState, e.X, e.Y, e.AllowedEffect, e.Effect)
+        mvarSuperNode = node
+        mvarBounds = nodeBounds
+        mvarPoint = nodePoint
+    End Sub
+
 #Region " Properties "
 
     ''' <summary>

@@ -7,6 +7,17 @@ Namespace BIAnalysis.Segmentation
 Partial Public Class SuperNodeMouseEventArgs
     Inherits System.Windows.Forms.MouseEventArgs
 
+    Private mvarSuperNode As SegmentationNode
+    Private mvarBounds As Rectangle
+    Private mvarPoint As Point
+
+    Public Sub New(ByVal e As System.Windows.Forms.MouseEventArgs, ByVal node As SegmentationNode, ByVal nodeBounds As Rectangle, ByVal nodePoint As Point)
+        MyBase.New(e.Button, e.Clicks, e.X, e.Y, e.Delta)
+        mvarSuperNode = node
+        mvarBounds = nodeBounds
+        mvarPoint = nodePoint
+    End Sub
+
 #Region " Properties "
 
     ''' <summary>

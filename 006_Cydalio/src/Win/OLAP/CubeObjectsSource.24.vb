@@ -27,59 +27,6 @@ Namespace Win.OLAP
 #End Region
 #Region "Private Methods"
 #Region "Event Handlers"
-        Private Sub OnItemDragForRankAnalysis(ByVal e As ItemDragEventArgs)
-            Try
-                ' Right-button drags are ignored so the right button stays free for the context
-                ' menu.
-                If e.Button = Windows.Forms.MouseButtons.Right Then
-                    Exit Sub
-                End If
-
-                Dim objList As New List(Of Object)
-
-                ' GetType Is compares exact types, so a node of any class derived from TreeNode
-                ' does not match and starts no drag.
-                If e.Item.GetType Is GetType(TreeNode) Then
-                    objList.Add(e.Item)
-
-                    ' Drop targets receive a List(Of Object) holding the node, not the node
-                    ' itself.
-                    Me.DoDragDrop(objList, DragDropEffects.Copy)
-
-                ElseIf e.Item.GetType Is GetType(ListViewItem) Then
-
-                Else
-                    Exit Sub
-                End If
-
-            Catch ex As Exception
-
-            End Try
-        End Sub
-
-        Private Sub OnItemDragForSegmentationAnalysis(ByVal e As ItemDragEventArgs)
-            Try
-                If e.Button = Windows.Forms.MouseButtons.Right Then
-                    Exit Sub
-                End If
-
-                Dim objList As New List(Of Object)
-
-                If e.Item.GetType Is GetType(TreeNode) Then
-                    objList.Add(e.Item)
-
-                    Me.DoDragDrop(objList, DragDropEffects.Copy)
-
-                ElseIf e.Item.GetType Is GetType(ListViewItem) Then
-
-                Else
-                    Exit Sub
-                End If
-
-            Catch ex As Exception
-
-            End Try
-        End Sub
 #End Region
 #Region "Prepare Menu"
         Private Sub PrepareContextMenu(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown

@@ -192,8 +192,6 @@ Partial Public MustInherit Class PivotGraph
 
     End Sub
 
-    Public MustOverride Sub ExecuteQuery() Implements Solutions.IQuery.ExecuteQuery
-
     Public ReadOnly Property IsExecuting() As Boolean Implements Solutions.IQuery.IsExecuting
         Get
 

@@ -15,8 +15,6 @@ Namespace Win.OLAP
         Implements Cydalio.Solutions.IQuery
         Implements Cydalio.Common.ISuperToolTip
 
-        Public MustOverride Sub PrepareDataLabels(ByVal MyShow As Boolean)
-
         Protected Overridable Sub PrepareDataLabels()
             Dim I As Integer, J As Integer, K As Integer
             Dim Total As Double

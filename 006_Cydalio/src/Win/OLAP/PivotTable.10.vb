@@ -191,16 +191,5 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        <Browsable(False)> Public ReadOnly Property ShowPlusMinusImages() As Boolean
-            Get
-                Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!ShowPlusMinusImages
-                    Return If(p Is Nothing OrElse p.Value Is Nothing, True, CBool(p.Value))
-                End If
-
-            End Get
-        End Property
-
     End Class
 End Namespace

@@ -44,10 +44,6 @@ Namespace Win.OLAP
         Implements Common.IImageList
         Implements Solutions.IQueryStatistics
 
-        Protected mvarPivotData As Cydalio.Olap.Data.PivotData
-        Protected mvarParserBuilder As Cydalio.OlapParser.ParserBuilder
-        Protected mvarDisplayMode As Cydalio.Olap.Data.PivotDisplayMode
-
 #Region "dsfsd"
 #Region "Enumerations"
 
@@ -56,8 +52,6 @@ Namespace Win.OLAP
 #Region "declarations"
 
         'Pivot Grids
-        Protected mvarPivotProperties As Cydalio.Olap.Data.PivotProperties
-
 #End Region
 #End Region
 
@@ -288,22 +282,6 @@ Namespace Win.OLAP
             End Set
         End Property
 
-
-        ''' <summary>
-        ''' Read-only here. It can change only through PivotProperties, and it defaults to False.
-        ''' </summary>
-        Public ReadOnly Property ShowDistinctMembersInRows As Boolean
-
-            Get
-
-                Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowDistinctMembersInRows")
-
-                Dim MyFound As Boolean = (MyProperty?.Value IsNot Nothing)
-                If MyFound Then Return CBool(CStr(MyProperty.Value))
-
-                Return False
-            End Get
-        End Property
 
 #End Region
     End Class

@@ -47,37 +47,6 @@ Partial Public MustInherit Class PivotTable
 
 #Region "  Settings "
 
-    Public WriteOnly Property UseCrossProductInColumns() As Boolean
-        Set(ByVal value As Boolean)
-            Dim mvarCommand As String
-            Dim mvarRebuild As Boolean
-
-            ' Nothing is changed or saved unless there is a current query with options.
-            mvarRebuild = Not Me.CurrentQuery Is Nothing AndAlso Not Me.CurrentQuery.Options Is Nothing
-
-            If Not mvarRebuild Then Exit Property
-
-            Me.CurrentQuery.Options.UseCrossProductInColumns = Not Me.CurrentQuery.Options.UseCrossProductInColumns
-
-            ' The setting is saved after the option changes, so it holds the option's new state.
-            Me.PivotProperties.SetValue("UseCrossProductInColumns", GetType(Boolean), Me.CurrentQuery.Options.UseCrossProductInColumns)
-
-            ' Column axis info is reset before the command is read, so the query below runs with
-            ' the changed column setting.
-            Me.CurrentQuery.Options.SetAxisInfo(PivotAxisIndex.ColumnAxis, False)
-
-            mvarCommand = mvarParserBuilder.FullCommand
-
-            mvarRebuild = Not String.IsNullOrEmpty(mvarCommand)
-
-            ' With an empty command the changed setting stays saved but no query runs.
-            If Not mvarRebuild Then Exit Property
-
-            Me.ExecuteQuery(mvarCommand)
-
-        End Set
-    End Property
-
     Public Property UseGenerateInRowsColumns() As Boolean
         Get
             Dim mvarProperty As PivotProperty

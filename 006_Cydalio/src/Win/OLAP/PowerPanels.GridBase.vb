@@ -20,7 +20,6 @@ Namespace Win.OLAP
 
 #Region " Variables & Declarations"
       Private mvarColorSchema As ColorSchemaEnum
-      Public Property QueryUsageMode() As QueryUsageMode
 #End Region
 
 #Region " Constructors & Destructors"

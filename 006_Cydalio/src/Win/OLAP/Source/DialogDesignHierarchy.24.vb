@@ -20,8 +20,6 @@ Partial Public Class DialogDesignHierarchy
     Implements Cydalio.Common.IColorSchema
     Implements Cydalio.Common.ISuperToolTip
 #Region " Events "
-    Private PopupMenu As ContextMenuStrip
-    Private MenuAdd As ToolStripMenuItem
 
     ''' <summary>
     ''' Children load lazily: an unloaded node holds a single child with the text "_node_Dummy_",

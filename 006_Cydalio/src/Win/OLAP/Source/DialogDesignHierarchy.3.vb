@@ -99,35 +99,15 @@ Namespace Win.OLAP.Source
 #End Region
 
 #Region "PivotData"
-        Public ReadOnly Property PivotData As Cydalio.Olap.Data.PivotData
-            Get
-                Return Me.mvarPivotData
-            End Get
-        End Property
 #End Region
 
 #Region "Hierarchy"
-        Public ReadOnly Property Hierarchy As Cydalio.Connectors.Olap.Hierarchy
-            Get
-                Return Me.mvarHierarchy
-            End Get
-        End Property
 #End Region
 
 #Region "Cube"
-        Public ReadOnly Property Cube As Cydalio.Connectors.Olap.Cube
-            Get
-                Return mvarCube
-            End Get
-        End Property
 #End Region
 
 #Region "ISuperToolTip"
-        Public ReadOnly Property ISuperToolTip As Cydalio.Common.ISuperToolTip
-            Get
-                Return mvarISuperToolTip
-            End Get
-        End Property
 #End Region
 
     End Class

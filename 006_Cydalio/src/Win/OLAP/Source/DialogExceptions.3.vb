@@ -45,12 +45,6 @@ Partial Public Class DialogExceptions
         SetColorSchema(myColorSchema)
 
     End Sub
-    ''' <summary>
-    ''' Every key press on the form is passed to HandleKeyDown.
-    ''' </summary>
-    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        HandleKeyDown(sender, e)
-    End Sub
 #End Region
 
 End Class

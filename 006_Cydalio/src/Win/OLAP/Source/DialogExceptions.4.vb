@@ -9,12 +9,6 @@ Namespace Win.OLAP.Source
         Inherits C1RibbonForm
         Implements IColorSchema
 
-        Public ReadOnly Property PivotException() As PivotException
-            Get
-                Return mvarException
-            End Get
-        End Property
-
         ''' <summary>
         ''' Steps run in a fixed order: the labels are localized first, the value ranges are widened
         ''' before InitializeControls writes the stored values, and mvarFirstPass is True only while

@@ -94,7 +94,7 @@ Partial Public Class DialogExceptions
         SetChanged()
     End Sub
 
-    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 ' The handler is called directly rather than through the button, so a disabled OK

@@ -98,26 +98,5 @@ Partial Public Class DialogIsolateMembersMore
         RefreshSelectedMembers()
     End Sub
 
-    Public ReadOnly Property ColorSchema As ColorSchemaEnum Implements IColorSchema.ColorSchema
-        Get
-            Select Case Me.VisualStyle
-                Case VisualStyle.Custom
-                    Return ColorSchemaEnum.Custom
-                Case VisualStyle.Office2007Blue
-                    Return ColorSchemaEnum.Office2007Blue
-                Case VisualStyle.Office2007Silver
-                    Return ColorSchemaEnum.Office2007Silver
-                Case VisualStyle.Office2007Black
-                    Return ColorSchemaEnum.Office2007Black
-                Case VisualStyle.Office2010Blue
-                    Return ColorSchemaEnum.Office2010Blue
-                Case VisualStyle.Office2010Silver
-                    Return ColorSchemaEnum.Office2010Silver
-                ' Any visual style not listed here is reported as Office2007Blue.
-                Case Else
-                    Return ColorSchemaEnum.Office2007Blue
-            End Select
-        End Get
-    End Property
 End Class
 End Namespace

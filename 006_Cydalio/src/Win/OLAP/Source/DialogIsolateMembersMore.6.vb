@@ -17,7 +17,26 @@ Partial Public Class DialogIsolateMembersMore
     ''' A schema outside the six listed cases leaves VisualStyle unchanged, and the trees then take
     ''' the colours of that earlier style.
     ''' </summary>
-    Public WriteOnly Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+    Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+        Get
+            Select Case Me.VisualStyle
+                Case VisualStyle.Custom
+                    Return Constants.ColorSchemaEnum.Custom
+                Case VisualStyle.Office2007Blue
+                    Return Constants.ColorSchemaEnum.Office2007Blue
+                Case VisualStyle.Office2007Silver
+                    Return Constants.ColorSchemaEnum.Office2007Silver
+                Case VisualStyle.Office2007Black
+                    Return Constants.ColorSchemaEnum.Office2007Black
+                Case VisualStyle.Office2010Blue
+                    Return Constants.ColorSchemaEnum.Office2010Blue
+                Case VisualStyle.Office2010Silver
+                    Return Constants.ColorSchemaEnum.Office2010Silver
+                ' Any visual style not listed here is reported as Office2007Blue.
+                Case Else
+                    Return Constants.ColorSchemaEnum.Office2007Blue
+            End Select
+        End Get
         Set(ByVal MyValue As Cydalio.Common.Constants.ColorSchemaEnum)
 
 

@@ -37,13 +37,11 @@ Namespace Win.OLAP.Source
 
 
         'Members 
-        Private mvarHierarchy As Hierarchy
 #End Region
 #Region "INITIAL METHODS"
-        Private mvarFirstPass As Boolean
 
 
-        Public Sub Initialize(ByVal MyShowToolbar As Boolean)
+        Public Overloads Sub Initialize(ByVal MyShowToolbar As Boolean)
             Dim MyLevel As Level
 
             ToolbarMain.Visible = MyShowToolbar
@@ -206,7 +204,7 @@ Namespace Win.OLAP.Source
 #End Region
 
 #Region "LOCAL METHODS"
-        Private Sub Initialize(ByRef MyMembers As Members)
+        Private Overloads Sub Initialize(ByRef MyMembers As Members)
             Dim MyNode As TreeNode
 
             ' With an empty or missing list, nothing is cleared and the current tree stays.
@@ -229,7 +227,7 @@ Namespace Win.OLAP.Source
             End If
         End Sub
 
-        Private Sub Initialize(ByRef MySearchConditions As SearchConditions)
+        Private Overloads Sub Initialize(ByRef MySearchConditions As SearchConditions)
             Dim MyCVMember As CVMember
             Dim MyExpression As String
             Dim MyMembers As Members

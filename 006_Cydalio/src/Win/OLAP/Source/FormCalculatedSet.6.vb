@@ -223,24 +223,6 @@ Namespace Win.OLAP.Source
 
 #Region "Interface implementation "
 
-        ''' <summary>
-        ''' Maps the ribbon visual style to the shared colour scheme.
-        ''' </summary>
-        Public ReadOnly Property ColorSchema() As Common.Constants.ColorSchemaEnum Implements IColorSchema.ColorSchema
-            Get
-                Select Case Me.VisualStyle
-                    Case C1.Win.C1Ribbon.VisualStyle.Custom : Return Common.Constants.ColorSchemaEnum.Custom
-                    Case C1.Win.C1Ribbon.VisualStyle.Office2007Blue : Return Common.Constants.ColorSchemaEnum.Blue
-                    Case C1.Win.C1Ribbon.VisualStyle.Office2007Silver : Return Common.Constants.ColorSchemaEnum.Silver
-                    Case C1.Win.C1Ribbon.VisualStyle.Office2007Black : Return Common.Constants.ColorSchemaEnum.Black
-                    Case C1.Win.C1Ribbon.VisualStyle.Windows7 : Return Common.Constants.ColorSchemaEnum.Windows7
-                    Case C1.Win.C1Ribbon.VisualStyle.Office2010Blue : Return Common.Constants.ColorSchemaEnum.Office2010Blue
-                    ' Any visual style not listed above falls back to Blue.
-                    Case Else : Return Common.Constants.ColorSchemaEnum.Blue
-                End Select
-            End Get
-        End Property
-
 
 #End Region
 

@@ -15,7 +15,19 @@ Partial Public Class FormCalculatedSet
 
     ' A - Variables --------------------------------------------------------------
 
-    Public WriteOnly Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+    Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+        Get
+            Select Case Me.VisualStyle
+                Case C1.Win.C1Ribbon.VisualStyle.Custom : Return Common.Constants.ColorSchemaEnum.Custom
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Blue : Return Common.Constants.ColorSchemaEnum.Blue
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Silver : Return Common.Constants.ColorSchemaEnum.Silver
+                Case C1.Win.C1Ribbon.VisualStyle.Office2007Black : Return Common.Constants.ColorSchemaEnum.Black
+                Case C1.Win.C1Ribbon.VisualStyle.Windows7 : Return Common.Constants.ColorSchemaEnum.Windows7
+                Case C1.Win.C1Ribbon.VisualStyle.Office2010Blue : Return Common.Constants.ColorSchemaEnum.Office2010Blue
+                ' Any visual style not listed above falls back to Blue.
+                Case Else : Return Common.Constants.ColorSchemaEnum.Blue
+            End Select
+        End Get
         Set(ByVal MyValue As Common.Constants.ColorSchemaEnum)
             ' Values not listed here leave the visual style and panel colour unchanged.
             Select Case MyValue

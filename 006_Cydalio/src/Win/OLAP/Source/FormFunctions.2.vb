@@ -117,7 +117,16 @@ Partial Public Class FormFunctions
                 Case Else : Return ColorSchemaEnum.Blue
             End Select
         End Get
-        Set(ByVal value As ColorSchemaEnum)
+        Set(ByVal MyValue As ColorSchemaEnum)
+            ' A value not listed here leaves the current VisualStyle unchanged.
+            Select Case MyValue
+                Case ColorSchemaEnum.Blue : Me.VisualStyle = VisualStyle.Office2007Blue
+                Case ColorSchemaEnum.Black : Me.VisualStyle = VisualStyle.Office2007Black
+                Case ColorSchemaEnum.Silver : Me.VisualStyle = VisualStyle.Office2007Silver
+                Case ColorSchemaEnum.None : Me.VisualStyle = VisualStyle.Custom
+                Case ColorSchemaEnum.Green : Me.VisualStyle = VisualStyle.Office2010Blue
+                Case ColorSchemaEnum.Black2010 : Me.VisualStyle = VisualStyle.Office2010Black
+            End Select
         End Set
     End Property
 

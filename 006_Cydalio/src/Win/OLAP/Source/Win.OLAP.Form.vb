@@ -21,23 +21,6 @@ Namespace Win.OLAP.Source
         Inherits C1RibbonForm
         Implements IColorSchema
 
-        ''' <summary>
-        ''' Write-only because the form only applies the theme and never reports it back.
-        ''' </summary>
-        Public WriteOnly Property ColorSchema() As ColorSchemaEnum Implements IColorSchema.ColorSchema
-            Set(ByVal MyValue As ColorSchemaEnum)
-                ' A value not listed here leaves the current VisualStyle unchanged.
-                Select Case MyValue
-                    Case ColorSchemaEnum.Blue : Me.VisualStyle = VisualStyle.Office2007Blue
-                    Case ColorSchemaEnum.Black : Me.VisualStyle = VisualStyle.Office2007Black
-                    Case ColorSchemaEnum.Silver : Me.VisualStyle = VisualStyle.Office2007Silver
-                    Case ColorSchemaEnum.None : Me.VisualStyle = VisualStyle.Custom
-                    Case ColorSchemaEnum.Green : Me.VisualStyle = VisualStyle.Office2010Blue
-                    Case ColorSchemaEnum.Black2010 : Me.VisualStyle = VisualStyle.Office2010Black
-                End Select
-            End Set
-        End Property
-
 #Region " Prepare Functions "
         Private Sub PrepareFunctions(Optional ByVal myfunctionname As String = "")
             ' Clearing first keeps repeated calls from listing each function twice.
