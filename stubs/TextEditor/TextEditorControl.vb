@@ -2,8 +2,9 @@
 ' serves. It holds only the members that PowerPanels calls and is built on a RichTextBox: typing,
 ' selecting, inserting at the caret and the clipboard are the RichTextBox's own; undo and redo keep
 ' their own history of the text, as Mono's RichTextBox undo loses characters. The
-' display options (line numbers, rulers, folding, markers) are kept but not drawn, and the text is
-' not highlighted.
+' display options (line numbers, rulers, folding, markers, indent guides, bookmarks) and the editing
+' options other than read-only and tab keys (auto indent, overwrite, undo limit, wrap column, caret
+' beyond the line end) are kept but not applied, and the text is not highlighted.
 Imports System.ComponentModel
 Imports ICSharpCode.TextEditor.Document
 
@@ -52,6 +53,23 @@ Namespace ICSharpCode.TextEditor
             End Set
         End Property
 
+        Public Property AcceptsTab As Boolean
+            Get
+                Return AreaControl.TextArea.AcceptsTab
+            End Get
+            Set(value As Boolean)
+                AreaControl.TextArea.AcceptsTab = value
+            End Set
+        End Property
+
+        Public Property AcceptsReturn As Boolean = True
+        Public Property AllowCaretBeyondEOL As Boolean
+        Public Property AutoIndent As Boolean
+        Public Property Overwrite As Boolean
+        Public Property UndoLimit As Integer = -1
+        Public Property WrapColumn As Integer = -1
+        Public Property ShowIndentGuides As Boolean
+        Public Property ShowBookmarks As Boolean
         Public Property ShowInvalidLines As Boolean
         Public Property ShowLineNumbers As Boolean
         Public Property ShowSpaces As Boolean
