@@ -1,0 +1,652 @@
+' Stand-in for Analysis Services' MDX engine: a small parser and evaluator of the queries the program
+' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
+' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES and CELL PROPERTIES (read, not used), sets in braces,
+' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
+' .LastChild/.Siblings/.DefaultMember, ranges (a:b), CrossJoin or *, and the functions listed in Call.
+' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
+' Anything else raises AdomdErrorResponseException.
+Imports System.Globalization
+Imports System.Text.RegularExpressions
+
+Namespace Microsoft.AnalysisServices.AdomdClient
+
+    Friend NotInheritable Class MdxQuery
+
+        Private Enum Kind
+            Name
+            Key
+            Word
+            Str
+            Num
+            Sym
+            [End]
+        End Enum
+
+        Private Structure Token
+            Public Kind As Kind
+            Public Text As String
+        End Structure
+
+        Private ReadOnly Database As CubeDatabase
+        Private Tokens As List(Of Token)
+        Private Pos As Integer
+        Private Cube As CubeDef
+        Private ReadOnly Names As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+        Private Slicer As New List(Of Member())
+
+        Friend Sub New(database As CubeDatabase, text As String, parameters As AdomdParameterCollection)
+            Me.Database = database
+            For Each p In parameters
+                Dim value = If(TypeOf p.Value Is String, """" & CStr(p.Value).Replace("""", """""") & """",
+                               Convert.ToString(p.Value, CultureInfo.InvariantCulture))
+                text = Regex.Replace(text, "@" & Regex.Escape(p.ParameterName.TrimStart("@"c)) & "\b", value.Replace("$", "$$"))
+            Next
+            Tokens = Tokenize(text)
+        End Sub
+
+        Private Shared Sub Fail(what As String)
+            Throw New AdomdErrorResponseException("The Analysis Services stand-in can't evaluate this query: " & what & ".")
+        End Sub
+
+#Region " Tokens "
+        Private Shared Function Tokenize(text As String) As List(Of Token)
+            Dim result As New List(Of Token)
+            Dim i = 0
+            While i < text.Length
+                Dim c = text(i)
+                If Char.IsWhiteSpace(c) Then
+                    i += 1
+                ElseIf text.Substring(i).StartsWith("--") OrElse text.Substring(i).StartsWith("//") Then
+                    While i < text.Length AndAlso text(i) <> vbLf
+                        i += 1
+                    End While
+                ElseIf text.Substring(i).StartsWith("/*") Then
+                    Dim close = text.IndexOf("*/", i + 2)
+                    i = If(close < 0, text.Length, close + 2)
+                ElseIf c = "["c OrElse (c = "&"c AndAlso i + 1 < text.Length AndAlso text(i + 1) = "["c) Then
+                    Dim isKey = c = "&"c
+                    If isKey Then i += 1
+                    Dim sb As New Text.StringBuilder()
+                    i += 1
+                    While i < text.Length
+                        If text(i) = "]"c Then
+                            If i + 1 < text.Length AndAlso text(i + 1) = "]"c Then
+                                sb.Append("]"c)
+                                i += 1
+                            Else
+                                Exit While
+                            End If
+                        Else
+                            sb.Append(text(i))
+                        End If
+                        i += 1
+                    End While
+                    If i >= text.Length Then Fail("a name in brackets is not closed")
+                    i += 1
+                    result.Add(New Token With {.Kind = If(isKey, Kind.Key, Kind.Name), .Text = sb.ToString()})
+                ElseIf c = """"c OrElse c = "'"c Then
+                    Dim sb As New Text.StringBuilder()
+                    i += 1
+                    While i < text.Length AndAlso Not (text(i) = c AndAlso Not (i + 1 < text.Length AndAlso text(i + 1) = c))
+                        If text(i) = c Then i += 1
+                        sb.Append(text(i))
+                        i += 1
+                    End While
+                    i += 1
+                    result.Add(New Token With {.Kind = Kind.Str, .Text = sb.ToString()})
+                ElseIf Char.IsDigit(c) Then
+                    Dim start = i
+                    While i < text.Length AndAlso (Char.IsDigit(text(i)) OrElse text(i) = "."c)
+                        i += 1
+                    End While
+                    result.Add(New Token With {.Kind = Kind.Num, .Text = text.Substring(start, i - start)})
+                ElseIf Char.IsLetter(c) OrElse c = "_"c Then
+                    Dim start = i
+                    While i < text.Length AndAlso (Char.IsLetterOrDigit(text(i)) OrElse text(i) = "_"c OrElse text(i) = "$"c)
+                        i += 1
+                    End While
+                    result.Add(New Token With {.Kind = Kind.Word, .Text = text.Substring(start, i - start)})
+                Else
+                    result.Add(New Token With {.Kind = Kind.Sym, .Text = c})
+                    i += 1
+                End If
+            End While
+            result.Add(New Token With {.Kind = Kind.End, .Text = ""})
+            Return result
+        End Function
+
+        Private ReadOnly Property Peek(Optional ahead As Integer = 0) As Token
+            Get
+                Return Tokens(Math.Min(Pos + ahead, Tokens.Count - 1))
+            End Get
+        End Property
+
+        Private Function IsWord(word As String, Optional ahead As Integer = 0) As Boolean
+            Return Peek(ahead).Kind = Kind.Word AndAlso String.Equals(Peek(ahead).Text, word, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Private Function IsSym(sym As String) As Boolean
+            Return Peek.Kind = Kind.Sym AndAlso Peek.Text = sym
+        End Function
+
+        Private Function Accept(text As String) As Boolean
+            If IsWord(text) OrElse IsSym(text) Then
+                Pos += 1
+                Return True
+            End If
+            Return False
+        End Function
+
+        Private Sub Expect(text As String)
+            If Not Accept(text) Then Fail("'" & text & "' expected where '" & Peek.Text & "' stands")
+        End Sub
+#End Region
+
+#Region " Query "
+        Friend Function Execute() As CellSet
+            If IsWord("EVALUATE") OrElse IsWord("DEFINE") Then Fail("it evaluates MDX only, not DAX")
+            If IsWord("WITH") Then Fail("calculated members and sets (WITH) are not supported")
+            Expect("SELECT")
+            FindCube()
+            Dim axes As New SortedDictionary(Of Integer, List(Of Member()))
+            Dim nonEmpty As New HashSet(Of Integer)
+            If Not IsWord("FROM") Then
+                Do
+                    Dim isNonEmpty = Accept("NON")
+                    If isNonEmpty Then Expect("EMPTY")
+                    Dim tuples = ParseSet()
+                    If Accept("DIMENSION") OrElse IsWord("PROPERTIES") Then
+                        Expect("PROPERTIES")
+                        ' The stand-in's members carry their properties anyway: the names are skipped.
+                        While Peek.Kind = Kind.Name OrElse Peek.Kind = Kind.Key OrElse (Peek.Kind = Kind.Word AndAlso Not IsWord("ON")) OrElse IsSym(".") OrElse IsSym(",")
+                            Pos += 1
+                        End While
+                    End If
+                    Expect("ON")
+                    Dim number = AxisNumber()
+                    If axes.ContainsKey(number) Then Fail("axis " & number & " is given twice")
+                    axes(number) = tuples
+                    If isNonEmpty Then nonEmpty.Add(number)
+                Loop While Accept(",")
+            End If
+            Expect("FROM")
+            If Peek.Kind <> Kind.Name Then Fail("FROM must name a cube")
+            Pos += 1
+            If Accept("WHERE") Then Slicer = ToSet(ParsePrimary())
+            Dim asked As New List(Of String)
+            If Accept("CELL") Then
+                Expect("PROPERTIES")
+                Do
+                    asked.Add(Peek.Text)
+                    Pos += 1
+                Loop While Accept(",")
+            End If
+            Accept(";")
+            If Peek.Kind <> Kind.End Then Fail("unexpected '" & Peek.Text & "'")
+            If axes.Count > 0 AndAlso axes.Keys.Last() <> axes.Count - 1 Then Fail("the axes must be numbered from 0 without a gap")
+            If Slicer.Count = 0 Then Slicer.Add(New Member() {})
+
+            Dim lists = axes.Values.ToList()
+            For Each number In nonEmpty
+                lists(number) = lists(number).Where(Function(t) AnyValue(lists, number, t)).ToList()
+            Next
+            Return Build(lists, asked)
+        End Function
+
+        ''' <summary>Reads the FROM clause first: names resolve against the cube that it names.</summary>
+        Private Sub FindCube()
+            Dim depth = 0
+            For i = Pos To Tokens.Count - 2
+                Dim t = Tokens(i)
+                If t.Kind = Kind.Sym AndAlso "({".Contains(t.Text) Then depth += 1
+                If t.Kind = Kind.Sym AndAlso ")}".Contains(t.Text) Then depth -= 1
+                If depth = 0 AndAlso t.Kind = Kind.Word AndAlso t.Text.Equals("FROM", StringComparison.OrdinalIgnoreCase) Then
+                    If Tokens(i + 1).Kind = Kind.Sym AndAlso Tokens(i + 1).Text = "(" Then Fail("subselects are not supported")
+                    Cube = Database.Cubes.FirstOrDefault(Function(c) c.Name.Equals(Tokens(i + 1).Text, StringComparison.OrdinalIgnoreCase))
+                    If Cube Is Nothing Then Throw New AdomdErrorResponseException("The cube '" & Tokens(i + 1).Text & "' either does not exist or has not been processed.")
+                    For Each d In Cube.DimensionList
+                        Names(d.UniqueName) = d
+                        For Each h In d.HierarchyList
+                            Names(h.UniqueName) = h
+                            h.LevelList.ForEach(Sub(l) Names(l.UniqueName) = l)
+                            h.MemberList.ForEach(Sub(m) Names(m.UniqueName) = m)
+                        Next
+                    Next
+                    Cube.NamedSetList.ForEach(Sub(s) Names(s.UniqueName) = s)
+                    Return
+                End If
+            Next
+            Fail("FROM is missing")
+        End Sub
+
+        Private Function AxisNumber() As Integer
+            Dim names = {"COLUMNS", "ROWS", "PAGES", "SECTIONS", "CHAPTERS"}
+            For i = 0 To names.Length - 1
+                If Accept(names(i)) Then Return i
+            Next
+            If Accept("AXIS") Then
+                Expect("(")
+                Dim n = AxisNumber()
+                Expect(")")
+                Return n
+            End If
+            If Peek.Kind = Kind.Num Then
+                Pos += 1
+                Return CInt(Tokens(Pos - 1).Text)
+            End If
+            Fail("an axis name expected")
+            Return -1
+        End Function
+#End Region
+
+#Region " Cells "
+        ''' <summary>The sum of the coordinates' measure (else the first) over the fact rows under every
+        ''' other coordinate member, over each slicer tuple; Nothing when no fact row lies there.</summary>
+        Private Function CellValue(coordinates As IEnumerable(Of Member)) As Object
+            Dim total = 0.0, found = False
+            For Each slice In Slicer
+                Dim all = coordinates.Concat(slice).ToList()
+                Dim measureMember = all.LastOrDefault(Function(m) m.Measure IsNot Nothing)
+                Dim measure = If(measureMember Is Nothing, Cube.MeasureList(0), measureMember.Measure)
+                Dim filters = all.Where(Function(m) m.Measure Is Nothing AndAlso m.Type <> MemberTypeEnum.All).ToList()
+                For Each row In Cube.Facts
+                    Dim value As Double
+                    If row.Values.TryGetValue(measure, value) AndAlso
+                        filters.All(Function(m) m.LeafKeys.Contains(row.Keys(m.Hierarchy.Dimension))) Then
+                        total += value
+                        found = True
+                    End If
+                Next
+            Next
+            Return If(found, CObj(total), Nothing)
+        End Function
+
+        ''' <summary>Whether a tuple of one axis has a value against some position of the other axes.</summary>
+        Private Function AnyValue(lists As List(Of List(Of Member())), axis As Integer, tuple As Member()) As Boolean
+            Dim others = lists.Where(Function(l, i) i <> axis).ToList()
+            For Each combination In Combine(others)
+                If CellValue(tuple.Concat(combination)) IsNot Nothing Then Return True
+            Next
+            Return False
+        End Function
+
+        ''' <summary>Every combination of one tuple an axis, the first axis varying fastest.</summary>
+        Private Shared Iterator Function Combine(lists As List(Of List(Of Member()))) As IEnumerable(Of Member())
+            If lists.Count = 0 Then
+                Yield New Member() {}
+                Return
+            End If
+            For Each rest In Combine(lists.Skip(1).ToList())
+                For Each t In lists(0)
+                    Yield t.Concat(rest).ToArray()
+                Next
+            Next
+        End Function
+
+        Private Function Build(lists As List(Of List(Of Member())), asked As List(Of String)) As CellSet
+            Dim axes As New List(Of Axis)
+            For i = 0 To lists.Count - 1
+                axes.Add(New Axis("Axis" & i, HierarchiesOf(lists(i)), lists(i)))
+            Next
+            Dim cells As New List(Of Cell)
+            For Each coordinates In Combine(lists)
+                Dim value = CellValue(coordinates)
+                Dim measureMember = coordinates.Concat(Slicer(0)).LastOrDefault(Function(m) m.Measure IsNot Nothing)
+                Dim measure = If(measureMember Is Nothing, Cube.MeasureList(0), measureMember.Measure)
+                cells.Add(New Cell(cells.Count, value, measure.Format, asked))
+            Next
+            ' The filter axis holds the slicer and the default member of every hierarchy on no axis.
+            Dim used = New HashSet(Of Hierarchy)(lists.SelectMany(Function(l) HierarchiesOf(l)).Concat(Slicer(0).Select(Function(m) m.Hierarchy)))
+            Dim filter = Slicer.Select(Function(t) t.Concat(Cube.AllHierarchies().Where(Function(h) Not used.Contains(h)).Select(Function(h) h.Root)).ToArray()).ToList()
+            Return New CellSet(Cube, axes, New Axis("SlicerAxis", HierarchiesOf(filter), filter), cells)
+        End Function
+
+        Private Shared Function HierarchiesOf(tuples As List(Of Member())) As List(Of Hierarchy)
+            If tuples.Count = 0 Then Return New List(Of Hierarchy)
+            Return tuples(0).Select(Function(m) m.Hierarchy).ToList()
+        End Function
+
+        ''' <summary>The cell set as a table: a column of captions for each hierarchy on the rows, then a
+        ''' column for each column position named by its members' unique names.</summary>
+        Friend Shared Function Flatten(cells As CellSet) As DataTable
+            Dim table As New DataTable("Result")
+            Dim columns = If(cells.Axes.Count > 0, cells.Axes(0).Set.Tuples.List, New List(Of Tuple) From {New Tuple(0, New Member() {})})
+            Dim rows = If(cells.Axes.Count > 1, cells.Axes(1).Set.Tuples.List, New List(Of Tuple) From {New Tuple(0, New Member() {})})
+            Dim rowHierarchies = If(cells.Axes.Count > 1, cells.Axes(1).Set.Hierarchies.List, New List(Of Hierarchy))
+            For Each h In rowHierarchies
+                table.Columns.Add(h.UniqueName & ".[MEMBER_CAPTION]", GetType(String))
+            Next
+            For Each c In columns
+                Dim name = String.Join(".", c.Members.List.Select(Function(m) m.UniqueName))
+                table.Columns.Add(If(name = "", "Value", name), GetType(Double))
+            Next
+            For r = 0 To rows.Count - 1
+                Dim values As New List(Of Object)(rows(r).Members.List.Select(Function(m) CObj(m.Caption)))
+                For c = 0 To columns.Count - 1
+                    Dim value = cells.Cells(c + r * columns.Count).Value
+                    values.Add(If(value, DBNull.Value))
+                Next
+                table.Rows.Add(values.ToArray())
+            Next
+            Return table
+        End Function
+#End Region
+
+#Region " Sets "
+        Private Function ParseSet() As List(Of Member())
+            Dim result = ToSet(ParseRange())
+            Do
+                If Accept("*") Then
+                    result = CrossJoin(result, ToSet(ParseRange()))
+                ElseIf Accept("+") Then
+                    result = result.Concat(ToSet(ParseRange())).ToList()
+                ElseIf Accept("-") Then
+                    Dim removed = ToSet(ParseRange()).Select(AddressOf Key).ToList()
+                    result = result.Where(Function(t) Not removed.Contains(Key(t))).ToList()
+                Else
+                    Return result
+                End If
+            Loop
+        End Function
+
+        Private Function ParseRange() As Object
+            Dim first = ParsePrimary()
+            If Not Accept(":") Then Return first
+            Dim a = ToMember(first), b = ToMember(ParsePrimary())
+            Dim peers = a.Hierarchy.MemberList.Where(Function(m) m.Level Is a.Level).ToList()
+            Dim i = peers.IndexOf(a), j = peers.IndexOf(b)
+            If j < 0 Then Fail("a range must join two members of one level")
+            Return peers.Skip(Math.Min(i, j)).Take(Math.Abs(j - i) + 1).Select(Function(m) New Member() {m}).ToList()
+        End Function
+
+        Private Function ParsePrimary() As Object
+            Dim result As Object
+            If Accept("{") Then
+                Dim items As New List(Of Member())
+                If Not IsSym("}") Then
+                    Do
+                        items.AddRange(ParseSet())
+                    Loop While Accept(",")
+                End If
+                Expect("}")
+                result = items
+            ElseIf Accept("(") Then
+                Dim parts As New List(Of Object) From {ParseSet()}
+                While Accept(",")
+                    parts.Add(ParseSet())
+                End While
+                Expect(")")
+                result = parts(0)
+                For i = 1 To parts.Count - 1
+                    result = CrossJoin(DirectCast(result, List(Of Member())), DirectCast(parts(i), List(Of Member())))
+                Next
+            ElseIf Peek.Kind = Kind.Str Then
+                Pos += 1
+                result = Tokens(Pos - 1).Text
+            ElseIf Peek.Kind = Kind.Num Then
+                Pos += 1
+                result = Double.Parse(Tokens(Pos - 1).Text, CultureInfo.InvariantCulture)
+            ElseIf Peek.Kind = Kind.Word AndAlso Peek(1).Kind = Kind.Sym AndAlso Peek(1).Text = "(" Then
+                Dim name = Peek.Text.ToUpperInvariant()
+                Pos += 2
+                Dim args As New List(Of Object)
+                If Not IsSym(")") Then
+                    Do
+                        If Peek.Kind = Kind.Word AndAlso (Peek(1).Text = ")" OrElse Peek(1).Text = ",") AndAlso Not Names.ContainsKey(Peek.Text) Then
+                            args.Add(Peek.Text.ToUpperInvariant()) ' a flag such as SELF_AND_AFTER or RECURSIVE
+                            Pos += 1
+                        Else
+                            args.Add(ParseArgument())
+                        End If
+                    Loop While Accept(",")
+                End If
+                Expect(")")
+                result = [Call](name, args)
+            Else
+                result = ParsePath()
+            End If
+            Return Suffixes(result)
+        End Function
+
+        Private Function ParseArgument() As Object
+            Dim start = Pos
+            Dim one = ParseRange()
+            If IsSym(",") OrElse IsSym(")") Then Return one
+            Pos = start
+            Return ParseSet()
+        End Function
+
+        ''' <summary>A dotted name: the longest known unique name, then children, levels or members by name.</summary>
+        Private Function ParsePath() As Object
+            If Peek.Kind <> Kind.Name AndAlso Peek.Kind <> Kind.Word AndAlso Peek.Kind <> Kind.Key Then Fail("a name expected where '" & Peek.Text & "' stands")
+            Dim text = Segment(Peek)
+            Dim current As Object = Nothing
+            Names.TryGetValue(text, current)
+            Pos += 1
+            While IsSym(".") AndAlso (Peek(1).Kind = Kind.Name OrElse Peek(1).Kind = Kind.Key OrElse (Peek(1).Kind = Kind.Word AndAlso Not IsFunction(Peek(1).Text)))
+                Dim part = Peek(1)
+                text &= "." & Segment(part)
+                Dim found As Object = Nothing
+                If Names.TryGetValue(text, found) Then
+                    current = found
+                ElseIf current IsNot Nothing Then
+                    current = Navigate(current, part)
+                    If current Is Nothing Then Fail("no object '" & text & "' in the cube")
+                End If
+                Pos += 2
+            End While
+            If current Is Nothing Then Fail("no object '" & text & "' in the cube")
+            Return current
+        End Function
+
+        Private Shared Function Segment(t As Token) As String
+            Return If(t.Kind = Kind.Key, "&", "") & If(t.Kind = Kind.Word, "[" & t.Text & "]", CubeStore.Bracket(t.Text))
+        End Function
+
+        Private Shared Function IsFunction(word As String) As Boolean
+            Return {"MEMBERS", "ALLMEMBERS", "CHILDREN", "PARENT", "FIRSTCHILD", "LASTCHILD", "SIBLINGS", "DEFAULTMEMBER",
+                    "CURRENTMEMBER", "LEVEL", "HIERARCHY", "DIMENSION", "ITEM", "NAME", "UNIQUENAME"}.Contains(word.ToUpperInvariant())
+        End Function
+
+        Private Shared Function Matches(m As Member, part As Token) As Boolean
+            Return If(part.Kind = Kind.Key, String.Equals(m.Key, part.Text, StringComparison.OrdinalIgnoreCase),
+                      String.Equals(m.Name, part.Text, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(m.Key, part.Text, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        Private Shared Function Navigate(current As Object, part As Token) As Object
+            If TypeOf current Is Dimension Then
+                Return DirectCast(current, Dimension).HierarchyList.FirstOrDefault(Function(h) h.Name.Equals(part.Text, StringComparison.OrdinalIgnoreCase))
+            ElseIf TypeOf current Is Hierarchy Then
+                Dim h = DirectCast(current, Hierarchy)
+                Dim level = h.LevelList.FirstOrDefault(Function(l) part.Kind <> Kind.Key AndAlso l.Name.Equals(part.Text, StringComparison.OrdinalIgnoreCase))
+                Return If(CObj(level), h.MemberList.FirstOrDefault(Function(m) Matches(m, part)))
+            ElseIf TypeOf current Is Level Then
+                Dim l = DirectCast(current, Level)
+                Return l.Hierarchy.MemberList.FirstOrDefault(Function(m) m.Level Is l AndAlso Matches(m, part))
+            ElseIf TypeOf current Is Member Then
+                Return DirectCast(current, Member).Kids.FirstOrDefault(Function(m) Matches(m, part))
+            End If
+            Return Nothing
+        End Function
+
+        ''' <summary>.Members, .Children and the other navigations after an object.</summary>
+        Private Function Suffixes(current As Object) As Object
+            While IsSym(".") AndAlso Peek(1).Kind = Kind.Word
+                Dim word = Peek(1).Text.ToUpperInvariant()
+                Pos += 2
+                Select Case word
+                    Case "MEMBERS", "ALLMEMBERS"
+                        If TypeOf current Is Level Then
+                            current = ToSet(current)
+                        ElseIf TypeOf current Is Dimension Then
+                            current = Singles(DirectCast(current, Dimension).HierarchyList(0).MemberList)
+                        ElseIf TypeOf current Is Hierarchy Then
+                            current = Singles(DirectCast(current, Hierarchy).MemberList)
+                        Else
+                            Fail("." & word & " needs a level, hierarchy or dimension")
+                        End If
+                    Case "CHILDREN" : current = Singles(ToMember(current).Kids)
+                    Case "PARENT" : current = ToMember(current).ParentMember
+                    Case "FIRSTCHILD" : current = ToMember(current).Kids.FirstOrDefault()
+                    Case "LASTCHILD" : current = ToMember(current).Kids.LastOrDefault()
+                    Case "DEFAULTMEMBER" : current = ToMember(current).Hierarchy.Root
+                    Case "SIBLINGS"
+                        Dim m = ToMember(current)
+                        current = Singles(If(m.ParentMember Is Nothing, m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level), m.ParentMember.Kids))
+                    Case "LEVEL" : current = ToMember(current).Level
+                    Case Else : Fail("." & word & " is not supported")
+                End Select
+                If current Is Nothing Then current = New List(Of Member())
+            End While
+            Return current
+        End Function
+
+        Private Function [Call](name As String, args As List(Of Object)) As Object
+            Select Case name
+                Case "CROSSJOIN", "NONEMPTYCROSSJOIN"
+                    Dim result = ToSet(args(0))
+                    For i = 1 To args.Count - 1
+                        result = CrossJoin(result, ToSet(args(i)))
+                    Next
+                    If name = "NONEMPTYCROSSJOIN" Then result = result.Where(Function(t) CellValue(t) IsNot Nothing).ToList()
+                    Return result
+                Case "NONEMPTY"
+                    Dim measures = If(args.Count > 1, ToSet(args(1)), New List(Of Member()) From {New Member() {}})
+                    Return ToSet(args(0)).Where(Function(t) measures.Any(Function(m) CellValue(t.Concat(m)) IsNot Nothing)).ToList()
+                Case "HIERARCHIZE"
+                    Return ToSet(args(0)).OrderBy(Function(t) t, Comparer(Of Member()).Create(AddressOf CompareTuples)).ToList()
+                Case "ADDCALCULATEDMEMBERS", "DISTINCT"
+                    Return ToSet(args(0)).GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList()
+                Case "UNION"
+                    Return args.SelectMany(Function(a) ToSet(a)).GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList()
+                Case "EXCEPT"
+                    Dim removed = ToSet(args(1)).Select(AddressOf Key).ToList()
+                    Return ToSet(args(0)).Where(Function(t) Not removed.Contains(Key(t))).ToList()
+                Case "HEAD"
+                    Return ToSet(args(0)).Take(If(args.Count > 1, CInt(args(1)), 1)).ToList()
+                Case "TAIL"
+                    Dim all = ToSet(args(0))
+                    Return all.Skip(all.Count - If(args.Count > 1, CInt(args(1)), 1)).ToList()
+                Case "DESCENDANTS"
+                    Return Descendants(args)
+                Case "DRILLDOWNMEMBER"
+                    Dim targets = ToSet(args(1)).Select(Function(t) t(0)).ToList()
+                    Return DrillDown(ToSet(args(0)), Function(m) targets.Any(Function(x) x.UniqueName = m.UniqueName))
+                Case "DRILLDOWNLEVEL"
+                    Dim tuples = ToSet(args(0))
+                    If tuples.Count = 0 Then Return tuples
+                    Dim deepest = If(args.Count > 1 AndAlso TypeOf args(1) Is Level, DirectCast(args(1), Level).Number, tuples.Max(Function(t) t(0).Level.Number))
+                    Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
+                Case "STRTOMEMBER", "STRTOSET", "STRTOTUPLE"
+                    Dim saved = Tokens, savedPos = Pos
+                    Tokens = Tokenize(CStr(args(0)))
+                    Pos = 0
+                    Dim result = If(name = "STRTOMEMBER", ParsePrimary(), CObj(ParseSet()))
+                    Tokens = saved
+                    Pos = savedPos
+                    Return result
+            End Select
+            Fail("the function " & name & " is not supported")
+            Return Nothing
+        End Function
+
+        ''' <summary>Descendants(member or set, level or distance, flag); SELF by default, LEAVES included.</summary>
+        Private Function Descendants(args As List(Of Object)) As List(Of Member())
+            Dim result As New List(Of Member())
+            Dim flag = If(args.Count > 2, CStr(args(2)), "SELF")
+            For Each t In ToSet(args(0))
+                Dim top = t(0)
+                Dim depth = If(args.Count < 2, Integer.MaxValue, If(TypeOf args(1) Is Double, top.Level.Number + CInt(args(1)), ToLevel(args(1)).Number))
+                For Each m In top.Hierarchy.MemberList.Where(Function(x) top.IsAncestorOrSelfOf(x))
+                    Dim d = m.Level.Number
+                    Dim keep As Boolean
+                    Select Case flag
+                        Case "AFTER" : keep = d > depth
+                        Case "BEFORE" : keep = d < depth
+                        Case "BEFORE_AND_AFTER" : keep = d <> depth
+                        Case "SELF_AND_AFTER" : keep = d >= depth
+                        Case "SELF_AND_BEFORE" : keep = d <= depth
+                        Case "SELF_BEFORE_AFTER" : keep = True
+                        Case "LEAVES" : keep = m.Kids.Count = 0 AndAlso d <= depth
+                        Case Else : keep = d = depth OrElse (depth = Integer.MaxValue AndAlso m.Kids.Count = 0)
+                    End Select
+                    If keep Then result.Add(New Member() {m})
+                Next
+            Next
+            Return result
+        End Function
+
+        ''' <summary>Each tuple, followed by its first member's children when that member is chosen and
+        ''' the next tuple is not already one of them.</summary>
+        Private Shared Function DrillDown(tuples As List(Of Member()), chosen As Func(Of Member, Boolean)) As List(Of Member())
+            Dim result As New List(Of Member())
+            For i = 0 To tuples.Count - 1
+                Dim t = tuples(i)
+                result.Add(t)
+                Dim expanded = i + 1 < tuples.Count AndAlso tuples(i + 1)(0).ParentMember Is t(0)
+                If chosen(t(0)) AndAlso Not expanded Then
+                    result.AddRange(t(0).Kids.Select(Function(k) {k}.Concat(t.Skip(1)).ToArray()))
+                End If
+            Next
+            Return result
+        End Function
+
+        Private Shared Function CompareTuples(a As Member(), b As Member()) As Integer
+            For i = 0 To Math.Min(a.Length, b.Length) - 1
+                Dim order = a(i).Hierarchy.MemberList.IndexOf(a(i)).CompareTo(b(i).Hierarchy.MemberList.IndexOf(b(i)))
+                If order <> 0 Then Return order
+            Next
+            Return 0
+        End Function
+
+        Private Shared Function Key(t As Member()) As String
+            Return String.Join("|", t.Select(Function(m) m.UniqueName))
+        End Function
+
+        Private Shared Function Singles(members As IEnumerable(Of Member)) As List(Of Member())
+            Return members.Select(Function(m) New Member() {m}).ToList()
+        End Function
+
+        Private Shared Function CrossJoin(a As List(Of Member()), b As List(Of Member())) As List(Of Member())
+            Dim result As New List(Of Member())
+            For Each x In a
+                For Each y In b
+                    If x.Any(Function(m) y.Any(Function(n) n.Hierarchy Is m.Hierarchy)) Then Fail("a hierarchy appears twice in one tuple")
+                    result.Add(x.Concat(y).ToArray())
+                Next
+            Next
+            Return result
+        End Function
+
+        Private Function ToSet(value As Object) As List(Of Member())
+            If TypeOf value Is List(Of Member()) Then Return DirectCast(value, List(Of Member()))
+            If TypeOf value Is Level Then
+                Dim l = DirectCast(value, Level)
+                Return Singles(l.Hierarchy.MemberList.Where(Function(m) m.Level Is l))
+            End If
+            If TypeOf value Is NamedSet Then
+                Return ToSet([Call]("STRTOSET", New List(Of Object) From {DirectCast(value, NamedSet).Expression}))
+            End If
+            Return Singles({ToMember(value)})
+        End Function
+
+        Private Function ToMember(value As Object) As Member
+            If TypeOf value Is Member Then Return DirectCast(value, Member)
+            If TypeOf value Is Hierarchy Then Return DirectCast(value, Hierarchy).Root
+            If TypeOf value Is Dimension Then Return DirectCast(value, Dimension).HierarchyList(0).Root
+            Dim tuples = TryCast(value, List(Of Member()))
+            If tuples IsNot Nothing AndAlso tuples.Count = 1 AndAlso tuples(0).Length = 1 Then Return tuples(0)(0)
+            Fail("a member expected")
+            Return Nothing
+        End Function
+
+        Private Function ToLevel(value As Object) As Level
+            If TypeOf value Is Level Then Return DirectCast(value, Level)
+            Fail("a level expected")
+            Return Nothing
+        End Function
+#End Region
+
+    End Class
+
+End Namespace
