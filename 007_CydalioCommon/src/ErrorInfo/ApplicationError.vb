@@ -15,6 +15,10 @@ Namespace ErrorInfo
             MyBase.New(ApplicationName, Username, WorkstationName, UserID, Type, Severity, Number, Description, ModuleName, Source)
             Me.Update()
         End Sub
+        Public Sub New(ByVal Type As ErrorTypeEnum, ByVal Severity As ErrorSeverityEnum, ByVal [Exception] As System.Exception, ByVal ModuleName As String)
+            MyBase.New(Type, Severity, [Exception], ModuleName)
+            Me.Update()
+        End Sub
 #End Region
 
 #Region " Public Properties "

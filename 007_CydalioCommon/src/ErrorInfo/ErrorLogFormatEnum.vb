@@ -9,5 +9,6 @@ Namespace ErrorInfo
         Text
         XML
         Html
+        RawXML
     End Enum
 End Namespace

@@ -657,6 +657,25 @@ Namespace ErrorInfo
                 End Get
             End Property
 
+            ''' <summary>
+            ''' Starts the writer thread unless one is running: it waits the parent's Interval in
+            ''' seconds, then writes what the queue holds.
+            ''' </summary>
+            Public Sub RunThread()
+                If IsAlive Then Exit Sub
+                mvarIsCancelled = False
+                mvarThread = New System.Threading.Thread(AddressOf WriteAfterInterval)
+                mvarThread.IsBackground = True
+                mvarThread.Start()
+            End Sub
+
+            Private Sub WriteAfterInterval()
+                System.Threading.Thread.Sleep(CInt(mvarParent.Interval) * 1000)
+                SyncLock mvarParent
+                    mvarParent.WriteQueuedMessages()
+                End SyncLock
+            End Sub
+
             Public ReadOnly Property IsCancelled() As Boolean
                 Get
                     Return mvarIsCancelled

@@ -10,5 +10,6 @@ Namespace ErrorInfo
         WindowsLog
         Database
         Application
+        XmlFile
     End Enum
 End Namespace

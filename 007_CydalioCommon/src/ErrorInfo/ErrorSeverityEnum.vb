@@ -12,5 +12,13 @@ Namespace ErrorInfo
         Standard
         High
         Catastrophic
+        ApplicationCriticalError
+        Critical
+        [Error]
+        Information
+        Normal
+        Serious
+        Severe
+        Warning
     End Enum
 End Namespace

@@ -8,5 +8,10 @@ Namespace ErrorInfo
         ''' </summary>
         External
         Internal
+        Application
+        Core
+        GENERATE_SCORECARD
+        PIVOTDATA_CELLQUERY
+        Server
     End Enum
 End Namespace

@@ -11,5 +11,28 @@ Namespace ErrorInfo
         ''' </summary>
         [Error]
         Exception
+        AnalysisServer
+        Application
+        ApplicationError
+        Connection
+        CustomApplicationError
+        DBMSError
+        Data
+        DatabaseError
+        Generic
+        HighAlert
+        IO
+        InformationError
+        Logicial
+        Message
+        No_Connection
+        OLAP_Error
+        OperationError
+        OtherExceptions
+        RuntimeError
+        SQL
+        SQLError
+        SystemException
+        UI
     End Enum
 End Namespace

@@ -105,7 +105,7 @@ Namespace Math.Statistics.Distributions
                   Get
                         ' Location does not enter the variance. For example, Shape 2 and Scale 1
                         ' give Gamma(2) · 1 = 1.
-                        Return Math.SpecialFunctions.Gamma((mvarShape + 2) / mvarShape) * Pow(mvarScale, 2)
+                        Return SpecialFunctions.Gamma((mvarShape + 2) / mvarShape) * Pow(mvarScale, 2)
                   End Get
             End Property
             Public Overrides ReadOnly Property Skew() As Double
