@@ -67,7 +67,7 @@ Public Class CatalogItems
             ' Items directly under the server use a root path, so "Sales" becomes "/Sales".
             CType(mvarParent, ReportServer).DeleteItem("/" & Item.Name)
         ElseIf TypeOf mvarParent Is CatalogItem Then
-            CType(mvarParent, CatalogItem).Server.DeleteItem(Item.InnerItem.Path)
+            CType(mvarParent, CatalogItem).Server.DeleteItem(Item.ServiceItem.Path)
         End If
     End Sub
 

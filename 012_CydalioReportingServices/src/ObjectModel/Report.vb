@@ -26,7 +26,7 @@ Namespace ObjectModel
                     Dim bin As Byte()
                     Dim ms As MemoryStream
 
-                    bin = Me.Server.GetReportDefinition(Me.ServerItem.Path)
+                    bin = Me.Server.GetReportDefinition(Me.ServiceItem.Path)
                     ms = New MemoryStream(bin)
 
                     mvarRDL = New XmlDocument()
@@ -210,10 +210,10 @@ Namespace ObjectModel
                         Return mvarReportDataSources
                     End If
 
-                    Dim MyDataSources As DataSource()
+                    Dim MyDataSources As ReportingServices2005.DataSource()
                     ' One server call returns every data source of the report. A Nothing or empty
                     ' result yields an empty collection, so nothing is matched.
-                    MyDataSources = Me.Server.GetItemDataSources(Me.ServerItem.Path)
+                    MyDataSources = Me.Server.GetItemDataSources(Me.ServiceItem.Path)
                     If MyDataSources Is Nothing Then
                         Return mvarReportDataSources
                     End If
@@ -235,7 +235,7 @@ Namespace ObjectModel
                             DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
                         End If
 
-                        For Each ThisDataSource As DataSource In MyDataSources
+                        For Each ThisDataSource As ReportingServices2005.DataSource In MyDataSources
                             If ThisDataSource.Name.ToUpper().Equals(DataSourceName.ToUpper()) Then
                                 Select Case True
                                     ' An InvalidDataSourceReference leaves the definition as

@@ -18,6 +18,10 @@ Namespace ObjectModel
 
 		Private mvarReportDataSet As ReportDataSet 'copy of the internal object
 
+		Public Sub New(ByVal MyReportDataSet As ReportDataSet)
+			mvarReportDataSet = MyReportDataSet
+		End Sub
+
 #Region "Add"
 		Public Overloads Function Add(ByVal MyCategory As ReportDataSetField) As Integer
 

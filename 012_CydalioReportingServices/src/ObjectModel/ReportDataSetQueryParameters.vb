@@ -7,6 +7,10 @@ Public Class ReportDataSetQueryParameters
 #Region "Propiedades"
     Private mvarReportDataSetQuery As ReportDataSetQuery
 
+    Public Sub New(ByVal MyReportDataSetQuery As ReportDataSetQuery)
+        mvarReportDataSetQuery = MyReportDataSetQuery
+    End Sub
+
     Public Function Add(ByVal MyCategory As ReportDataSetQueryParameter) As Integer
         Dim Position As Integer
         Dim blnRepeatedReturn As Boolean

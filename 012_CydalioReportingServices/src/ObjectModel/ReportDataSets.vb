@@ -3,6 +3,10 @@ Namespace ObjectModel
 		Inherits BaseCollectionObject
 
 		Dim mvarReport As Report
+
+		Public Sub New(ByVal MyReport As Report)
+			mvarReport = MyReport
+		End Sub
         Public Function Add(ByVal MyCategory As ReportDataSet) As Integer
 
             ' A name already in the list is never added twice; the position of the set passed in

@@ -7,6 +7,10 @@ Namespace ObjectModel
 
 #Region " Class Member Declarations "
 		Private mvarReport As Report
+
+		Public Sub New(ByVal MyReport As Report)
+			mvarReport = MyReport
+		End Sub
 #End Region
 
 #Region " Public Methods "

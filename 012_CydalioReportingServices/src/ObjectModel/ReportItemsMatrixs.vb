@@ -21,6 +21,10 @@ Public Class ReportItemsMatrixs
 
     Private mvarReportBody As ReportBody
 
+    Public Sub New(ByVal MyReportBody As ReportBody)
+        mvarReportBody = MyReportBody
+    End Sub
+
     ''' <summary>
     ''' Names stay unique only through Add. If an item with the same Name is already present,
     ''' nothing is added and the index of the given item is returned instead.

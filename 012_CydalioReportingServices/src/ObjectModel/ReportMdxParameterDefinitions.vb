@@ -12,6 +12,10 @@ Public Class ReportMdxParameterDefinitions
 
     Private mvarReportMdxQuery As ReportMdxQuery
 
+    Public Sub New(ByVal MyReportMdxQuery As ReportMdxQuery)
+        mvarReportMdxQuery = MyReportMdxQuery
+    End Sub
+
 #End Region
 
 #Region "Standard Interfaces"

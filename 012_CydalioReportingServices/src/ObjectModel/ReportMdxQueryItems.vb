@@ -8,6 +8,10 @@ Public Class ReportMdxQueryItems
 
     Private mvarReportMdxQuery As ReportMdxQuery
 
+    Public Sub New(ByVal MyReportMdxQuery As ReportMdxQuery)
+        mvarReportMdxQuery = MyReportMdxQuery
+    End Sub
+
 
     Public Function Add(ByVal MyCategory As ReportMdxQueryItem) As Integer
 

@@ -7,6 +7,10 @@ Namespace ObjectModel
 
         Private mvarReportParameter As ReportParameter
 
+        Public Sub New(ByVal MyReportParameter As ReportParameter)
+            mvarReportParameter = MyReportParameter
+        End Sub
+
 #End Region
 
 #Region " Metodos "

@@ -4,6 +4,10 @@ Public Class ReportParameters
     Inherits BaseCollectionObject
     Private mvarReport As Report
 
+    Public Sub New(ByVal MyReport As Report)
+        mvarReport = MyReport
+    End Sub
+
     Public Function Add(ByVal MyCategory As ReportParameter) As Integer
         Dim NewIndex As Integer
         Dim Insert As Boolean

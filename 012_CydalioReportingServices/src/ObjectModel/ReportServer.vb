@@ -145,7 +145,7 @@ Namespace ObjectModel
                                     myItem = New Unknown
                             End Select
 
-                            myItem.SetCatalogItem = tempItem
+                            myItem.ServiceItem = tempItem
                             myItem.Server = Me
                             mvarCatalogItems.Add(myItem)
 
@@ -195,7 +195,7 @@ Namespace ObjectModel
                             MyItem = New Unknown
                     End Select
 
-                    MyItem.SetCatalogItem = tempItem
+                    MyItem.ServiceItem = tempItem
 
                     MyItem.Server = Me
 
@@ -253,7 +253,7 @@ Namespace ObjectModel
                             MyItem = New Unknown
                     End Select
 
-                    MyItem.SetCatalogItem = tempItem
+                    MyItem.ServiceItem = tempItem
                     MyItem.Server = Me
                     mycatalogitems.Add(MyItem)
 

@@ -20,6 +20,11 @@ Namespace ReportingServices2005
         ''' Each property casts its slot to a fixed type, so a slot's contents must match that type.
         ''' </summary>
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Policy()
             Get
@@ -37,6 +42,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Policy()
             Get
@@ -59,6 +69,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As String()
             Get
@@ -72,6 +87,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As String()
             Get
@@ -85,6 +105,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Warning()
             Get
@@ -98,6 +123,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         ''' <summary>
         ''' The model definition comes back as raw bytes and is not parsed here.
@@ -114,6 +144,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Warning()
             Get
@@ -127,6 +162,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As ModelCatalogItem()
             Get
@@ -140,6 +180,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Byte()
             Get
@@ -153,6 +198,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As ModelItem()
             Get
@@ -166,6 +216,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As String()
             Get
@@ -179,6 +234,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As Policy()
             Get
@@ -202,6 +262,11 @@ Namespace ReportingServices2005
         Inherits System.ComponentModel.AsyncCompletedEventArgs
         
         Private results() As Object
+
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
         
         Public ReadOnly Property Result() As ModelDrillthroughReport()
             Get

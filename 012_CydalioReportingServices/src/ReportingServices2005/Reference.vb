@@ -145,7 +145,7 @@ Namespace ReportingServices2005
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Friend Shared Function InvokeMethod(ByVal c As Object, ByVal d As Object, ByVal e As Object) As Object
-            Return DirectCast(c, System.Web.Services.Protocols.SoapHttpClientProtocol).Invoke(DirectCast(d, String), DirectCast(e, Object()))
+            Return DirectCast(c, ReportingService2005).Invoke(DirectCast(d, String), DirectCast(e, Object()))
         End Function
         
         ''' <summary>
@@ -164,7 +164,7 @@ Namespace ReportingServices2005
         ''' </summary>
         <MethodImpl(MethodImplOptions.NoInlining)>
         Friend Shared Sub InvokeMethodAsync(ByVal c As Object, ByVal d As Object, ByVal e As Object, ByVal f As Object, ByVal g As Object)
-            DirectCast(c, System.Web.Services.Protocols.SoapHttpClientProtocol).InvokeAsync(DirectCast(d, String), DirectCast(e, Object()), DirectCast(f, System.Threading.SendOrPostCallback), g)
+            DirectCast(c, ReportingService2005).InvokeAsync(DirectCast(d, String), DirectCast(e, Object()), DirectCast(f, System.Threading.SendOrPostCallback), g)
         End Sub
         
         ''' <summary>
