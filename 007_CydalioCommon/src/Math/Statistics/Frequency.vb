@@ -794,10 +794,10 @@ Namespace Math.Statistics
                 Case DistributionTypeEnum.Reciprocal : FrequencyPDF = ReciprocalPDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Rectangular : FrequencyPDF = RectangularPDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Semicircular : FrequencyPDF = SemicircularPDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
-                Case DistributionTypeEnum.Student
+                Case DistributionTypeEnum.StudentT
                     vAssigned = Not (Parameters Is Nothing)
                     If vAssigned Then FrequencyPDF = StudentTPDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0))) Else FrequencyPDF = Double.NaN
-                Case DistributionTypeEnum.Tri
+                Case DistributionTypeEnum.Triangular
                     vAssigned = Not (Parameters Is Nothing)
                     If vAssigned Then FrequencyPDF = TriangularPDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)) Else FrequencyPDF = Double.NaN
                 Case DistributionTypeEnum.Weinbull
@@ -848,7 +848,7 @@ Namespace Math.Statistics
                 Case DistributionTypeEnum.Reciprocal : FrequencyPDF = System.Math.Abs(ReciprocalCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev) - ReciprocalCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev))
                 Case DistributionTypeEnum.Rectangular : FrequencyPDF = System.Math.Abs(RectangularCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev) - RectangularCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev))
                 Case DistributionTypeEnum.Semicircular : FrequencyPDF = System.Math.Abs(SemicircularCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev) - SemicircularCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev))
-                Case DistributionTypeEnum.Student
+                Case DistributionTypeEnum.StudentT
                     vAssigned = Not (Parameters Is Nothing)
                     If vAssigned Then
                         FrequencyPDF = System.Math.Abs(StudentTCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0))) - StudentTCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0))))
@@ -858,7 +858,7 @@ Namespace Math.Statistics
                         ' catch it.
                         FrequencyPDF = Double.MinValue
                     End If
-                Case DistributionTypeEnum.Tri : FrequencyPDF = System.Math.Abs(TriangularCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)) - TriangularCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)))
+                Case DistributionTypeEnum.Triangular : FrequencyPDF = System.Math.Abs(TriangularCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)) - TriangularCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)))
                 Case DistributionTypeEnum.Weinbull : FrequencyPDF = System.Math.Abs(WeinbullCDF(X2, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)) - WeinbullCDF(X1, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0)))
             End Select
         End Function
@@ -904,14 +904,14 @@ Namespace Math.Statistics
                 Case DistributionTypeEnum.Reciprocal : FrequencyCDF = ReciprocalCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Rectangular : FrequencyCDF = RectangularCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Semicircular : FrequencyCDF = SemicircularCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev)
-                Case DistributionTypeEnum.Student
+                Case DistributionTypeEnum.StudentT
                     vAssigned = Not (Parameters Is Nothing)
                     If vAssigned Then
                         FrequencyCDF = StudentTCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0)))
                     Else
                         FrequencyCDF = Double.NaN
                     End If
-                Case DistributionTypeEnum.Tri : FrequencyCDF = TriangularCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
+                Case DistributionTypeEnum.Triangular : FrequencyCDF = TriangularCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
                 Case DistributionTypeEnum.Weinbull : FrequencyCDF = WeinbullCDF(X, Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
             End Select
         End Function
@@ -957,8 +957,8 @@ Namespace Math.Statistics
                 Case DistributionTypeEnum.Reciprocal : CharacteristicValues = ReciprocalCV(Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Rectangular : CharacteristicValues = RectangularCV(Me.FrequencyMedian, Me.FrequencyStdDev)
                 Case DistributionTypeEnum.Semicircular : CharacteristicValues = SemicircularCV(Me.FrequencyMedian, Me.FrequencyStdDev)
-                Case DistributionTypeEnum.Student : CharacteristicValues = StudentTCV(Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0)))
-                Case DistributionTypeEnum.Tri : CharacteristicValues = TriangularCV(Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
+                Case DistributionTypeEnum.StudentT : CharacteristicValues = StudentTCV(Me.FrequencyMedian, Me.FrequencyStdDev, CInt(Parameters(0)))
+                Case DistributionTypeEnum.Triangular : CharacteristicValues = TriangularCV(Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
                 Case DistributionTypeEnum.Weinbull : CharacteristicValues = WeinbullCV(Me.FrequencyMedian, Me.FrequencyStdDev, Parameters(0))
             End Select
         End Function
