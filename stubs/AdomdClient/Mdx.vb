@@ -2,7 +2,8 @@
 ' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
 ' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES and CELL PROPERTIES (read, not used), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
-' .LastChild/.Siblings/.DefaultMember, ranges (a:b), CrossJoin or *, and the functions listed in Call.
+' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember, ranges (a:b), CrossJoin
+' or *, Generate, and the functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
 ' Anything else raises AdomdErrorResponseException.
 Imports System.Globalization
@@ -33,6 +34,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private Cube As CubeDef
         Private ReadOnly Names As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Private Slicer As New List(Of Member())
+        ''' <summary>The current member of each hierarchy that Generate iterates.</summary>
+        Private Current As New Dictionary(Of Hierarchy, Member)
 
         Friend Sub New(database As CubeDatabase, text As String, parameters As AdomdParameterCollection)
             Me.Database = database
@@ -147,7 +150,23 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             If IsWord("EVALUATE") OrElse IsWord("DEFINE") Then Fail("it evaluates MDX only, not DAX")
             If IsWord("WITH") Then Fail("calculated members and sets (WITH) are not supported")
             Expect("SELECT")
-            FindCube()
+            Dim start = Pos
+            ' The cube and the slicer come first: the axes' names resolve in the cube, their values
+            ' (TopCount, NON EMPTY...) are taken under the slicer.
+            Pos = FindCube() + 2
+            If Accept("WHERE") Then Slicer = ToSet(ParsePrimary())
+            If Slicer.Count = 0 Then Slicer.Add(New Member() {})
+            Dim asked As New List(Of String)
+            If Accept("CELL") Then
+                Expect("PROPERTIES")
+                Do
+                    asked.Add(Peek.Text)
+                    Pos += 1
+                Loop While Accept(",")
+            End If
+            Accept(";")
+            If Peek.Kind <> Kind.End Then Fail("unexpected '" & Peek.Text & "'")
+            Pos = start
             Dim axes As New SortedDictionary(Of Integer, List(Of Member()))
             Dim nonEmpty As New HashSet(Of Integer)
             If Not IsWord("FROM") Then
@@ -170,21 +189,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Loop While Accept(",")
             End If
             Expect("FROM")
-            If Peek.Kind <> Kind.Name Then Fail("FROM must name a cube")
-            Pos += 1
-            If Accept("WHERE") Then Slicer = ToSet(ParsePrimary())
-            Dim asked As New List(Of String)
-            If Accept("CELL") Then
-                Expect("PROPERTIES")
-                Do
-                    asked.Add(Peek.Text)
-                    Pos += 1
-                Loop While Accept(",")
-            End If
-            Accept(";")
-            If Peek.Kind <> Kind.End Then Fail("unexpected '" & Peek.Text & "'")
             If axes.Count > 0 AndAlso axes.Keys.Last() <> axes.Count - 1 Then Fail("the axes must be numbered from 0 without a gap")
-            If Slicer.Count = 0 Then Slicer.Add(New Member() {})
 
             Dim lists = axes.Values.ToList()
             For Each number In nonEmpty
@@ -193,8 +198,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return Build(lists, asked)
         End Function
 
-        ''' <summary>Reads the FROM clause first: names resolve against the cube that it names.</summary>
-        Private Sub FindCube()
+        ''' <summary>Finds the FROM clause and the cube it names, and returns the index of FROM.</summary>
+        Private Function FindCube() As Integer
             Dim depth = 0
             For i = Pos To Tokens.Count - 2
                 Dim t = Tokens(i)
@@ -213,11 +218,13 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                         Next
                     Next
                     Cube.NamedSetList.ForEach(Sub(s) Names(s.UniqueName) = s)
-                    Return
+                    If Tokens(i + 1).Kind <> Kind.Name Then Fail("FROM must name a cube in brackets")
+                    Return i
                 End If
             Next
             Fail("FROM is missing")
-        End Sub
+            Return -1
+        End Function
 
         Private Function AxisNumber() As Integer
             Dim names = {"COLUMNS", "ROWS", "PAGES", "SECTIONS", "CHAPTERS"}
@@ -386,13 +393,16 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             ElseIf Peek.Kind = Kind.Num Then
                 Pos += 1
                 result = Double.Parse(Tokens(Pos - 1).Text, CultureInfo.InvariantCulture)
+            ElseIf IsWord("GENERATE") AndAlso Peek(1).Text = "(" Then
+                Pos += 2
+                result = Generate()
             ElseIf Peek.Kind = Kind.Word AndAlso Peek(1).Kind = Kind.Sym AndAlso Peek(1).Text = "(" Then
                 Dim name = Peek.Text.ToUpperInvariant()
                 Pos += 2
                 Dim args As New List(Of Object)
                 If Not IsSym(")") Then
                     Do
-                        If Peek.Kind = Kind.Word AndAlso (Peek(1).Text = ")" OrElse Peek(1).Text = ",") AndAlso Not Names.ContainsKey(Peek.Text) Then
+                        If Peek.Kind = Kind.Word AndAlso (Peek(1).Text = ")" OrElse Peek(1).Text = ",") AndAlso Not Names.ContainsKey("[" & Peek.Text & "]") Then
                             args.Add(Peek.Text.ToUpperInvariant()) ' a flag such as SELF_AND_AFTER or RECURSIVE
                             Pos += 1
                         Else
@@ -406,6 +416,36 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 result = ParsePath()
             End If
             Return Suffixes(result)
+        End Function
+
+        ''' <summary>Generate(set, expression [, ALL]): the expression evaluated once for each tuple of
+        ''' the set, with .CurrentMember standing for the tuple's members; repeats dropped without ALL.</summary>
+        Private Function Generate() As List(Of Member())
+            Dim source = ToSet(ParseArgument())
+            Expect(",")
+            Dim start = Pos
+            Dim saved = Current
+            Dim result As New List(Of Member())
+            For Each t In source
+                Current = New Dictionary(Of Hierarchy, Member)(saved)
+                For Each m In t
+                    Current(m.Hierarchy) = m
+                Next
+                Pos = start
+                result.AddRange(ToSet(ParseArgument()))
+            Next
+            Current = saved
+            Pos = start
+            Dim depth = 0
+            While depth > 0 OrElse Not (IsSym(",") OrElse IsSym(")"))
+                If Peek.Kind = Kind.End Then Fail("Generate is not closed")
+                If IsSym("(") OrElse IsSym("{") Then depth += 1
+                If IsSym(")") OrElse IsSym("}") Then depth -= 1
+                Pos += 1
+            End While
+            Dim all = Accept(",") AndAlso Accept("ALL")
+            Expect(")")
+            Return If(all, result, result.GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList())
         End Function
 
         Private Function ParseArgument() As Object
@@ -445,7 +485,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
 
         Private Shared Function IsFunction(word As String) As Boolean
             Return {"MEMBERS", "ALLMEMBERS", "CHILDREN", "PARENT", "FIRSTCHILD", "LASTCHILD", "SIBLINGS", "DEFAULTMEMBER",
-                    "CURRENTMEMBER", "LEVEL", "HIERARCHY", "DIMENSION", "ITEM", "NAME", "UNIQUENAME"}.Contains(word.ToUpperInvariant())
+                    "CURRENTMEMBER", "PREVMEMBER", "NEXTMEMBER", "FIRSTSIBLING", "LASTSIBLING", "LEVEL", "HIERARCHY", "DIMENSION", "ITEM", "NAME", "UNIQUENAME"}.Contains(word.ToUpperInvariant())
         End Function
 
         Private Shared Function Matches(m As Member, part As Token) As Boolean
@@ -490,6 +530,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Case "FIRSTCHILD" : current = ToMember(current).Kids.FirstOrDefault()
                     Case "LASTCHILD" : current = ToMember(current).Kids.LastOrDefault()
                     Case "DEFAULTMEMBER" : current = ToMember(current).Hierarchy.Root
+                    Case "CURRENTMEMBER"
+                        Dim h = ToMember(current).Hierarchy
+                        current = If(Me.Current.ContainsKey(h), Me.Current(h), h.Root)
+                    Case "PREVMEMBER", "NEXTMEMBER", "FIRSTSIBLING", "LASTSIBLING"
+                        Dim m = ToMember(current)
+                        Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level AndAlso (word.EndsWith("MEMBER") OrElse x.ParentMember Is m.ParentMember)).ToList()
+                        Dim i = peers.IndexOf(m) + If(word = "PREVMEMBER", -1, 1)
+                        current = If(word = "FIRSTSIBLING", peers.First(), If(word = "LASTSIBLING", peers.Last(), If(i >= 0 AndAlso i < peers.Count, peers(i), Nothing)))
                     Case "SIBLINGS"
                         Dim m = ToMember(current)
                         current = Singles(If(m.ParentMember Is Nothing, m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level), m.ParentMember.Kids))
@@ -529,6 +577,40 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Return all.Skip(all.Count - If(args.Count > 1, CInt(args(1)), 1)).ToList()
                 Case "DESCENDANTS"
                     Return Descendants(args)
+                Case "ANCESTOR"
+                    Dim m = ToMember(args(0))
+                    Dim depth = If(TypeOf args(1) Is Double, m.Level.Number - CInt(args(1)), ToLevel(args(1)).Number)
+                    While m IsNot Nothing AndAlso m.Level.Number > depth
+                        m = m.ParentMember
+                    End While
+                    Return If(m Is Nothing OrElse m.Level.Number <> depth, New List(Of Member()), Singles({m}))
+                Case "ASCENDANTS"
+                    Dim list As New List(Of Member)
+                    Dim m = ToMember(args(0))
+                    While m IsNot Nothing
+                        list.Add(m)
+                        m = m.ParentMember
+                    End While
+                    Return Singles(list)
+                Case "EXTRACT"
+                    Dim wanted = args.Skip(1).Select(Function(a) ToMember(a).Hierarchy).ToList()
+                    Return ToSet(args(0)).Select(Function(t) wanted.Select(Function(h) t.First(Function(m) m.Hierarchy Is h)).ToArray()).
+                        GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList()
+                Case "INTERSECT"
+                    Dim kept = ToSet(args(1)).Select(AddressOf Key).ToList()
+                    Return ToSet(args(0)).Where(Function(t) kept.Contains(Key(t))).ToList()
+                Case "TOPCOUNT", "BOTTOMCOUNT"
+                    Dim tuples = ToSet(args(0))
+                    If args.Count > 2 Then
+                        tuples = tuples.OrderBy(Function(t) Numeric(t, args(2))).ToList()
+                        If name = "TOPCOUNT" Then tuples.Reverse()
+                    End If
+                    Return tuples.Take(CInt(args(1))).ToList()
+                Case "ORDER"
+                    Dim tuples = ToSet(args(0))
+                    Dim ordered = tuples.OrderBy(Function(t) Numeric(t, args(1))).ToList()
+                    If args.Count > 2 AndAlso CStr(args(2)).EndsWith("DESC") Then ordered = tuples.OrderByDescending(Function(t) Numeric(t, args(1))).ToList()
+                    Return ordered
                 Case "DRILLDOWNMEMBER"
                     Dim targets = ToSet(args(1)).Select(Function(t) t(0)).ToList()
                     Return DrillDown(ToSet(args(0)), Function(m) targets.Any(Function(x) x.UniqueName = m.UniqueName))
@@ -589,6 +671,13 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 End If
             Next
             Return result
+        End Function
+
+        ''' <summary>A number or the value of the cell at the tuple and the expression's members (a measure).</summary>
+        Private Function Numeric(t As Member(), expression As Object) As Double
+            If TypeOf expression Is Double Then Return CDbl(expression)
+            Dim value = CellValue(t.Concat(ToSet(expression).FirstOrDefault()))
+            Return If(value Is Nothing, Double.MinValue, CDbl(value))
         End Function
 
         Private Shared Function CompareTuples(a As Member(), b As Member()) As Integer
