@@ -480,5 +480,35 @@ Namespace My.Resources
                 Return ResourceManager.GetString("ELEMENT_BORDER", resourceCulture)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property ELEMENT_NAME() As String
+            Get
+                Return ResourceManager.GetString("ELEMENT_NAME", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ELEMENT_NONE() As String
+            Get
+                Return ResourceManager.GetString("ELEMENT_NONE", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ELEMENT_OPERATOR() As String
+            Get
+                Return ResourceManager.GetString("ELEMENT_OPERATOR", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ELEMENT_OPTIONS() As String
+            Get
+                Return ResourceManager.GetString("ELEMENT_OPTIONS", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property ELEMENT_OUTSIDE() As String
+            Get
+                Return ResourceManager.GetString("ELEMENT_OUTSIDE", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace
