@@ -12,7 +12,7 @@ Partial Public Class PivotGraphColorGenerator
             ' default is written back into the field, so a read changes state. Assigning
             ' Color.Empty later brings the default back on the next read.
             If mvarDataPoint43Color.IsEmpty Then _
-                mvarDataPoint43Color = FromArgb(&H6E6E6E)  'MediumDarkGray
+                mvarDataPoint43Color = Color.FromArgb(&HFF6E6E6E)  'MediumDarkGray
 
             Return mvarDataPoint43Color
         End Get
@@ -27,7 +27,7 @@ Partial Public Class PivotGraphColorGenerator
             ' Same fallback rule as DataPoint43Color: an empty colour is replaced by a fixed value
             ' and stored.
             If mvarDataPoint44Color.IsEmpty Then _
-                mvarDataPoint44Color = FromArgb(&HADADAD)
+                mvarDataPoint44Color = Color.FromArgb(&HFFADADAD)
 
             Return mvarDataPoint44Color
         End Get
@@ -40,7 +40,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint45Color() As Color
         Get
             If mvarDataPoint45Color.IsEmpty Then _
-                mvarDataPoint45Color = FromArgb(&HC1FF84)
+                mvarDataPoint45Color = Color.FromArgb(&HFFC1FF84)
 
             Return mvarDataPoint45Color
         End Get
@@ -54,7 +54,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint46Color() As Color
         Get
             If mvarDataPoint46Color.IsEmpty Then _
-                mvarDataPoint46Color = FromArgb(&HFFFF00)
+                mvarDataPoint46Color = Color.FromArgb(&HFFFFFF00)
 
             Return mvarDataPoint46Color
         End Get
@@ -68,7 +68,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint47Color() As Color
         Get
             If mvarDataPoint47Color.IsEmpty Then _
-                mvarDataPoint47Color = FromArgb(&HB3B300)
+                mvarDataPoint47Color = Color.FromArgb(&HFFB3B300)
 
             Return mvarDataPoint47Color
         End Get
@@ -82,7 +82,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint48Color() As Color
         Get
             If mvarDataPoint48Color.IsEmpty Then _
-                mvarDataPoint48Color = FromArgb(&H848400)
+                mvarDataPoint48Color = Color.FromArgb(&HFF848400)
 
             Return mvarDataPoint48Color
         End Get
@@ -96,7 +96,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint49Color() As Color
         Get
             If mvarDataPoint49Color.IsEmpty Then _
-                mvarDataPoint49Color = FromArgb(&HCECE)
+                mvarDataPoint49Color = Color.FromArgb(&HFF00CECE)
 
             Return mvarDataPoint49Color
         End Get
@@ -110,7 +110,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property DataPoint50Color() As Color
         Get
             If mvarDataPoint50Color.IsEmpty Then _
-                mvarDataPoint50Color = FromArgb(&H5BFFFF)
+                mvarDataPoint50Color = Color.FromArgb(&HFF5BFFFF)
 
             Return mvarDataPoint50Color
         End Get
@@ -137,7 +137,7 @@ Partial Public Class PivotGraphColorGenerator
         Get
             ' Background and plot area use the same fallback value.
             If mvarBackgroundColor.IsEmpty Then _
-                mvarBackgroundColor = FromArgb(&HFFFFFF)
+                mvarBackgroundColor = Color.FromArgb(&HFFFFFFFF)
 
             Return mvarBackgroundColor
         End Get
@@ -150,7 +150,7 @@ Partial Public Class PivotGraphColorGenerator
     Public Property PlotAreaColor() As Color
         Get
             If mvarPlotAreaColor.IsEmpty Then _
-                mvarPlotAreaColor = FromArgb(&HFFFFFF)
+                mvarPlotAreaColor = Color.FromArgb(&HFFFFFFFF)
 
             Return mvarPlotAreaColor
         End Get

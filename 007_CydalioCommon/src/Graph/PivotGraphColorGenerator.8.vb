@@ -26,5 +26,12 @@ Partial Public Class PivotGraphColorGenerator
     End If
   End Function
 
+  ''' <summary>
+  ''' Reads back a colour that BuildString wrote as its ToArgb number.
+  ''' </summary>
+  Private Function ExtractValue(ByVal MyName As String, ByVal MyValue As String) As Color
+    Return Color.FromArgb(CInt(Replace(Replace(MyValue, MyName, ""), ";", "")))
+  End Function
+
 End Class
 End Namespace

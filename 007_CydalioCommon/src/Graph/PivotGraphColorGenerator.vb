@@ -10,6 +10,8 @@ Partial Public Class PivotGraphColorGenerator
     Private mvarBackgroundColor As Color
     Private mvarPlotAreaColor As Color
     Private mvarIsDefault As Boolean
+    Public Property GradiantFirst As Boolean
+    Public Property GradiantLast As Boolean
 
 
     ''' <summary>
