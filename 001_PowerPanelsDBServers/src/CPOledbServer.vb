@@ -243,7 +243,7 @@ Public Class CPOledbServer
     Protected Overrides Sub SetConnectString()
         mvarConnectionString = String.Empty
         Select Case Me.mvarProvider
-            Case Cydalio.Common.Constants.OleDBProviderEnum.THOT_IBMDB2count
+            Case OleDBProviderExtraEnum.THOT_IBMDB2count
                 mvarConnectionString = mvarConnectionString & "Provider=IBMDA400;"
                 mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
                 mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
@@ -253,11 +253,11 @@ Public Class CPOledbServer
                 mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
                 mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
                 mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
-            Case Cydalio.Common.Constants.OleDBProviderEnum.UDABIServerV5_teraData
+            Case OleDBProviderExtraEnum.UDABIServerV5_teraData
                 mvarConnectionString = mvarConnectionString & "Provider=ADSDSOObject;"
                 mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
                 mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
-            Case Cydalio.Common.Constants.OleDBProviderEnum.TERADATA_Value
+            Case OleDBProviderExtraEnum.TERADATA_Value
                 ' With no URL the string names a Provider and Data Source. With a URL it gives URL
                 ' and Database in their place, and ServerName supplies Database.
                 If mvarURL.Equals(String.Empty) Then
@@ -275,7 +275,7 @@ Public Class CPOledbServer
                     mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 End If
-            Case Cydalio.Common.Constants.OleDBProviderEnum.OraOleDb_Oracle
+            Case OleDBProviderExtraEnum.OraOleDb_Oracle
                 If mvarURL.Equals(String.Empty) Then
                     mvarConnectionString = mvarConnectionString & "Provider=Commerce.DSO.1;"
                     mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
@@ -291,7 +291,7 @@ Public Class CPOledbServer
                     mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 End If
-            Case Cydalio.Common.Constants.OleDBProviderEnum.ADS_AdvantageDatabase_Server
+            Case OleDBProviderExtraEnum.ADS_AdvantageDatabase_Server
                 mvarConnectionString = mvarConnectionString & "Provider=Advantage OLE DB Provider;"
                 mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
                 ' For this provider the UserName and Password properties supply ServerType and

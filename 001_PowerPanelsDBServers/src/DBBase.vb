@@ -213,6 +213,11 @@ Public MustInherit Class DBDatabase
         mvarServer = MyServer
     End Sub
 
+    Protected Sub New(ByVal MyServer As DBServer, ByVal MyName As String)
+        Me.New(MyServer)
+        Me.Name = MyName
+    End Sub
+
 #Region " Object Properties "
     ''' <summary>
     ''' DataBase Connection String
@@ -288,6 +293,11 @@ Public Class DBTable
         ' The constructor is Friend, so only code in this assembly can create tables. The
         ' database passed in is held as the table's parent.
         mvarDBDatabase = MyServer
+    End Sub
+
+    Friend Sub New(ByVal MyServer As DBDatabase, ByVal MyName As String)
+        Me.New(MyServer)
+        Me.Name = MyName
     End Sub
 
 #Region "General Database Table Properties"

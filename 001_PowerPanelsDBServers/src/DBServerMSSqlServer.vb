@@ -33,7 +33,7 @@ Public Class DBServerMSSqlServer
       Return False
    End Function
 
-   Public Overrides ReadOnly Property DBDatabases() As Data.Objects.DBDatabases
+   Public Overrides ReadOnly Property DBDatabases() As DBDatabases
       Get
          If Me.mvarDBDatabases Is Nothing Then
             Me.mvarDBDatabases = New DBDatabases(Me)

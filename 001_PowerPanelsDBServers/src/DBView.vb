@@ -15,6 +15,11 @@ Public Class DBView
         mvarDBDatabase = MyServer
     End Sub
 
+    Friend Sub New(ByVal MyServer As DBDatabase, ByVal MyName As String)
+        Me.New(MyServer)
+        Me.Name = MyName
+    End Sub
+
 #End Region
 
 #Region "IServerDBObject"

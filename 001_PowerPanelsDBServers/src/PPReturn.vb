@@ -9,7 +9,7 @@ Imports System.Data.OleDb
 ''' <remarks>Class is serialized to be sent to the client side</remarks>
 ''' --------------------------------------------------------------------------------------------------
 Public Class PPReturn
-    Implements Cydalio.Common.IPPReturn
+    Implements IPPReturn
     Protected mvarDataSet As DataSet
     Protected mvarParameterCount As Integer
     Protected mvarParameters As PPParameters
@@ -22,7 +22,7 @@ Public Class PPReturn
     ''' <summary>Returns the first DataTable</summary>
     ''' <returns>The First DataTable</returns>
     '''--------------------------------------------------------------------------------
-    Public ReadOnly Property DataTable() As DataTable Implements Cydalio.Common.IPPReturn.DataTable
+    Public ReadOnly Property DataTable() As DataTable Implements IPPReturn.DataTable
         Get
             ' Nothing until a PrepareDataSet call has added a table, for example after a Nothing
             ' or unsupported reader.
@@ -37,7 +37,7 @@ Public Class PPReturn
     ''' <summary>Returns the result dataset</summary>
     ''' <returns>The Resultant dataset</returns>
     '''--------------------------------------------------------------------------------
-    Public ReadOnly Property DataSet() As System.Data.DataSet Implements Cydalio.Common.IPPReturn.DataSet
+    Public ReadOnly Property DataSet() As System.Data.DataSet Implements IPPReturn.DataSet
         Get
             ' Created on first access, so DataSet is never Nothing. DataTable and IsDataAvailable
             ' return Nothing or False only because no table or no row exists.
@@ -51,7 +51,7 @@ Public Class PPReturn
     ''' <summary>Returns or sets User Exra Data</summary>
     ''' <remarks>Can be used to add custom information by the custom RDBS types</remarks>
     '''--------------------------------------------------------------------------------
-    Public Overridable Property ExtraData() As Object Implements Cydalio.Common.IPPReturn.ExtraData
+    Public Overridable Property ExtraData() As Object Implements IPPReturn.ExtraData
         Get
             Return mvarExtraData
         End Get
@@ -63,7 +63,7 @@ Public Class PPReturn
     ''' <summary>Returns or sets the number of parameters returned</summary>
     ''' <remarks>Can be used for while returning data</remarks>
     '''--------------------------------------------------------------------------------
-    Public Overridable Property ParameterCount() As Integer Implements Cydalio.Common.IPPReturn.ParameterCount
+    Public Overridable Property ParameterCount() As Integer Implements IPPReturn.ParameterCount
         Get
             Return mvarParameterCount
         End Get
@@ -77,7 +77,7 @@ Public Class PPReturn
     ''' <summary>Returns a collection of parameters returned</summary>
     ''' <remarks>Can be used for while returning data</remarks>
     '''--------------------------------------------------------------------------------
-    Public Overridable Property Parameters() As PPParameters Implements Cydalio.Common.IPPReturn.Parameters
+    Public Overridable Property Parameters() As PPParameters Implements IPPReturn.Parameters
         Get
             ' An empty collection is created on demand, so assigning Nothing and reading again
             ' yields a new empty collection rather than Nothing.
@@ -94,7 +94,7 @@ Public Class PPReturn
     ''' <summary>Returns or sets the number of rows affected by INSERT, DELETE or ROP</summary>
     ''' <remarks>Can be used for while returning data</remarks>
     '''--------------------------------------------------------------------------------
-    Public Overridable Property RecordsAffected() As Integer Implements Cydalio.Common.IPPReturn.RecordsAffected
+    Public Overridable Property RecordsAffected() As Integer Implements IPPReturn.RecordsAffected
         Get
             Return mvarRecordsAffected
         End Get
@@ -108,7 +108,7 @@ Public Class PPReturn
     ''' <remarks>Returns true if data was returned through a select query and false otherwise</remarks>
     ''' <returns>True if data is available and false otherwise</returns>
     '''--------------------------------------------------------------------------------
-    Public ReadOnly Property IsDataAvailable() As Boolean Implements Cydalio.Common.IPPReturn.IsDataAvailable
+    Public ReadOnly Property IsDataAvailable() As Boolean Implements IPPReturn.IsDataAvailable
         Get
             ' Only the first table is tested. For tables built by the Oracle, OleDb and ODBC
             ' overloads the name row counts, so a query with no records still gives True whenever
@@ -126,7 +126,7 @@ Public Class PPReturn
     ''' <summary>Returns or sets if the process is succesful</summary>
     ''' <remarks>If true then the data is returned successfully</remarks>
     '''--------------------------------------------------------------------------------
-    Public Property IsSucess() As Boolean Implements Cydalio.Common.IPPReturn.IsSucess
+    Public Property IsSucess() As Boolean Implements IPPReturn.IsSucess
         Get
             Return mvarIsSucess
         End Get
@@ -440,7 +440,7 @@ Public Class PPReturn
     '''--------------------------------------------------------------------------------
     ''' <summary>Returns and sets the last error</summary>
     '''--------------------------------------------------------------------------------
-    Public Property LastError() As Cydalio.Common.ErrorInfo.ApplicationError Implements Cydalio.Common.IPPReturn.LastError
+    Public Property LastError() As Cydalio.Common.ErrorInfo.ApplicationError Implements IPPReturn.LastError
         Get
             Return mvarLastError
         End Get

@@ -52,6 +52,20 @@ Public Class PPParameter : Inherits DBParameter
     End Sub
 
     ''' <summary>
+    ''' The form the repository's stored procedure calls use: name, SQL Server type, size,
+    ''' direction and value.
+    ''' </summary>
+    Public Sub New(ByVal parameterName As String, ByVal dbType As SqlDbType, ByVal size As Integer,
+                   ByVal direction As ParameterDirection, ByVal value As Object)
+        Me.New()
+        mvarParameterName = parameterName
+        mvarSqlDbType = dbType
+        mvarSize = size
+        mvarDirection = direction
+        mvarValue = value
+    End Sub
+
+    ''' <summary>
     ''' Only the DbParameter contract uses this. The factory methods read the provider-specific type
     ''' properties, so setting DbType alone leaves generated parameters unchanged.
     ''' </summary>
@@ -252,4 +266,14 @@ Public Class PPParameter : Inherits DBParameter
         Return param
     End Function
 #End Region
+End Class
+
+''' <summary>
+''' The output parameters that a stored procedure call hands back in PPReturn.Parameters, looked
+''' up by their ParameterName.
+''' </summary>
+Public Class PPParameters : Inherits System.Collections.ObjectModel.KeyedCollection(Of String, PPParameter)
+    Protected Overrides Function GetKeyForItem(ByVal item As PPParameter) As String
+        Return item.ParameterName
+    End Function
 End Class

@@ -6,4 +6,10 @@ Public Enum ServerEnum As Integer
     Oracle = 1
     ODBC = 2
     OLEDB = 3
+    ' The names that the server classes and their callers give the same kinds.
+    SqlServer = MSSqlServer
+    OracleServer = Oracle
+    ODBCServer = ODBC
+    OleDBServer = OLEDB
+    MySQL = 4
 End Enum

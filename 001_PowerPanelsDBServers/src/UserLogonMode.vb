@@ -4,4 +4,5 @@
 Public Enum UserLogonMode As Integer
     Integrated = 0
     Standard = 1
+    Registered = Standard
 End Enum
