@@ -1,1 +1,2 @@
-' Stand-in (see README.md): the types of this project replace an outside library that no registry here serves.
+' Stand-in for ADOMD.NET (Microsoft.AnalysisServices.AdomdClient) and, in process, for the Analysis Services
+' server it talks to (see README.md): the served package does not run under Mono and no server can be had here.

@@ -127,6 +127,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private mState As ConnectionState = ConnectionState.Closed
         Private mDatabase As CubeDatabase
         Private mFileName As String
+        Private mSessionID As String = ""
 
         Public Sub New()
         End Sub
@@ -160,6 +161,32 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Get
                 If mDatabase IsNot Nothing Then Return mDatabase.Name
                 Return Setting("Initial Catalog", "Catalog")
+            End Get
+        End Property
+
+        ''' <summary>The stand-in's own version, for client, provider and server alike.</summary>
+        Public ReadOnly Property ClientVersion As String
+            Get
+                Return GetType(AdomdConnection).Assembly.GetName().Version.ToString()
+            End Get
+        End Property
+
+        Public ReadOnly Property ProviderVersion As String
+            Get
+                Return ClientVersion
+            End Get
+        End Property
+
+        Public ReadOnly Property ServerVersion As String
+            Get
+                Return ClientVersion
+            End Get
+        End Property
+
+        ''' <summary>A new identifier each time the connection opens.</summary>
+        Public ReadOnly Property SessionID As String
+            Get
+                Return mSessionID
             End Get
         End Property
 
@@ -204,6 +231,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Throw New AdomdConnectionException("The cube file '" & mFileName & "' can't be read: " & ex.Message, ex)
             End Try
             mState = ConnectionState.Open
+            mSessionID = Guid.NewGuid().ToString().ToUpperInvariant()
             Dim catalog = Setting("Initial Catalog", "Catalog")
             If catalog <> "" Then ChangeDatabase(catalog)
         End Sub
@@ -239,11 +267,15 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return SchemaRowsets.Fill(Opened, schemaName, restrictions)
         End Function
 
+        ''' <summary>Restrictions given by position: CATALOG_NAME, SCHEMA_NAME, CUBE_NAME, then the rowset's own.</summary>
+        Public Function GetSchemaDataSet(schemaName As String, restrictions As Object()) As DataSet
+            Return SchemaRowsets.Fill(Opened, schemaName, restrictions)
+        End Function
+
         Public Function GetSchemaDataSet(schema As Guid, restrictions As AdomdRestrictionCollection) As DataSet
             Return SchemaRowsets.Fill(Opened, AdomdSchemaGuid.RowsetOf(schema), restrictions)
         End Function
 
-        ''' <summary>Restrictions given by position, in the order of the rowset's columns.</summary>
         Public Function GetSchemaDataSet(schema As Guid, restrictions As Object()) As DataSet
             Return SchemaRowsets.Fill(Opened, AdomdSchemaGuid.RowsetOf(schema), restrictions)
         End Function
