@@ -32,6 +32,14 @@ Partial Public Class ParserObject
         mvarObjectType = ParserObjectEnum.Undefined
     End Sub
 
+    ''' <summary>
+    ''' Takes the kind and the server object from the Extract overload that fits the object's type.
+    ''' </summary>
+    Public Sub New(ByVal MyObject As Object)
+        Me.New()
+        Me.GetType().InvokeMember("Extract", Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, Me, New Object() {MyObject})
+    End Sub
+
 #Region "Extractors"
     ''' <summary>
     ''' Each Extract overload sets the same three fields: server object, kind and validity. The

@@ -19,9 +19,9 @@ Public Class Actions
         End Get
     End Property
 
-    Public ReadOnly Property ObjectType() As Cydalio.Common.Enums.ObjectTypeEnum Implements Cydalio.Common.IBaseCollection.ObjectType
+    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements Cydalio.Common.IBaseCollection.ObjectType
         Get
-            Return Cydalio.Common.Enums.ObjectTypeEnum.BaseCollection
+            Return ObjectTypeEnum.BaseCollection
         End Get
     End Property
 

@@ -17,25 +17,25 @@ Public MustInherit Class BaseCollection(Of T As IBaseObject)
 
 #Region "    Properties    "
 
-    Public ReadOnly Property ObjectID() As String Implements IBaseObject.ObjectID
+    Public ReadOnly Property ObjectID() As String Implements IBaseCollection.ObjectID
         Get
             Return mvarObjectID
         End Get
     End Property
 
-    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements IBaseObject.ObjectType
+    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements IBaseCollection.ObjectType
         Get
             Return ObjectTypeEnum.BaseCollection
         End Get
     End Property
 
-    Public ReadOnly Property LongTooltip() As String Implements IBaseObject.LongTooltip
+    Public ReadOnly Property LongTooltip() As String Implements IBaseCollection.LongTooltip
         Get
             Return String.Empty
         End Get
     End Property
 
-    Public ReadOnly Property ShortTooltip() As String Implements IBaseObject.ShortTooltip
+    Public ReadOnly Property ShortTooltip() As String Implements IBaseCollection.ShortTooltip
         Get
             Return mvarShortTooltip
         End Get
@@ -45,7 +45,7 @@ Public MustInherit Class BaseCollection(Of T As IBaseObject)
 
 #Region "    Constructor Methods    "
 
-    Public Overridable Sub SetToolTip()
+    Public Overridable Sub SetToolTip() Implements IBaseCollection.SetToolTip
     End Sub
 
 #End Region

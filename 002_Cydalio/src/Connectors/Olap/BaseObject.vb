@@ -141,6 +141,12 @@ Namespace Connectors.Olap
             End Set
         End Property
 
+        Public Overridable ReadOnly Property ObjectType() As ObjectTypeEnum Implements IBaseObject.ObjectType
+            Get
+                Return ObjectTypeEnum.BaseObject
+            End Get
+        End Property
+
         Public Overridable ReadOnly Property ObjectID() As String Implements IBaseObject.ObjectID
             Get
                 Dim zRetValue As String = String.Empty

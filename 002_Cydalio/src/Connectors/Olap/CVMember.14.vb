@@ -10,7 +10,6 @@ Namespace Connectors.Olap
 
 #Region " Properties "
 
-        Public Property XMLString() As String
 
         ''' <summary>
         ''' Tooltip HTML: caption title, a rule, then the expression.

@@ -12,7 +12,7 @@ Namespace Connectors.Olap
         ''' &lt;CVMember&gt; element. Otherwise it writes &lt;CVMembers&gt;: the first parent's XML,
         ''' then a &lt;CVMemberParent&gt; element.
         ''' </summary>
-        Private Function GetXMLString(ByVal MyMember As Level) As String
+        Private Overloads Function GetXMLString(ByVal MyMember As Level) As String
             Dim oSb As Text.StringBuilder
             Dim oSearchConditions As SearchConditions
             Dim oSearchCondition As SearchCondition

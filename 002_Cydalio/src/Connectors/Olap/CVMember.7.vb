@@ -14,7 +14,7 @@ Namespace Connectors.Olap
         ''' Returns an empty string for a missing member. Without a Hierarchy it writes one
         ''' &lt;CVMember&gt; element; with one it writes the parent chain inside &lt;CVMembers&gt;.
         ''' </summary>
-        Private Function GetXMLString(ByVal MyMember As Member) As String
+        Private Overloads Function GetXMLString(ByVal MyMember As Member) As String
 
             Dim strXML As String
             Dim strBuilder As System.Text.StringBuilder

@@ -16,6 +16,17 @@ Namespace Connectors.Olap
 
 #Region " Constructor "
 
+        Private mvarParent As Object
+        Private mvarType As CalculatedMemberType
+
+        Public Sub New(ByVal MyParentMember As Member)
+            mvarParent = MyParentMember
+        End Sub
+
+        Public Sub New(ByVal MyParentMember As Level)
+            mvarParent = MyParentMember
+        End Sub
+
         Public Function Clone(ByRef MyParentMember As Member) As CalculatedMember
             Dim MyCalculatedMember As CalculatedMember
             Dim MyNewCalculatedMember As CalculatedMember
@@ -351,7 +362,7 @@ Namespace Connectors.Olap
         ''' The value is untyped. The other accessors only recognise a value whose type is exactly
         ''' Member or Level, and treat anything else as no parent.
         ''' </summary>
-        Public Property ParentMember() As Object
+        Public Property ParentMember() As Object Implements ICalculatedMember.ParentMember
             Get
                 Return mvarParent
             End Get
@@ -621,7 +632,7 @@ Namespace Connectors.Olap
                     ' inserted. For example, 620 characters become the first 500 followed by
                     ' "...".
                     If ExpressionText.Length > 500 Then
-                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.Substring(0, Math.Min(500, ExpressionText.Length)) & "...")
+                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.Substring(0, System.Math.Min(500, ExpressionText.Length)) & "...")
                     Else
                         RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText)
                     End If

@@ -63,7 +63,7 @@ Public Class CalculatedSets
             Return mvarShortTooltip
         End Get
     End Property
-    Public Sub SetToolTip()
+    Public Sub SetToolTip() Implements IBaseCollection.SetToolTip
     End Sub
 
 

@@ -64,6 +64,12 @@ Namespace Connectors.Olap
 
         Public MustOverride Sub Execute(ByRef MyPivotData As PivotData)
 
+        Public MustOverride ReadOnly Property Dimensions() As Dimensions
+
+        Public MustOverride ReadOnly Property KPIs() As KPIs
+
+        Public MustOverride ReadOnly Property DefaultMeasure() As Measure
+
 #End Region
 
 #Region " Properties "

@@ -4,7 +4,7 @@ Imports Cydalio.Common.TextUtilities
 
 Namespace Connectors.Olap
 Partial Public Class DAXFunctionsClient
-    Implements Cydalio.IPivotQueryFunctionClient
+    Implements IPivotQueryFunctionClient
 
 #Region " DAX Functions "
 

@@ -22,6 +22,11 @@ Namespace Connectors.Olap
 		Public MustOverride Sub Disconnect() Implements IDatabase.Disconnect
 		Public MustOverride Sub RefreshConnection()
 		Public MustOverride Sub ResetConnection(ByVal MyConnection As Object)
+		Public MustOverride ReadOnly Property Cubes() As Cubes
+		Public MustOverride ReadOnly Property Dimensions() As Dimensions
+		Public MustOverride ReadOnly Property IsConnected() As Boolean
+		Public MustOverride ReadOnly Property ActiveConnection() As Object
+		Public MustOverride ReadOnly Property ActiveConnectionString() As String
 
 #Region "Properties"
 

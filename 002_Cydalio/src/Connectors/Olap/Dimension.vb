@@ -31,6 +31,11 @@ Namespace Connectors.Olap
             mvarCube = MyCube
         End Sub
 
+        Public Sub New(ByRef MyCube As Cube, ByVal MyName As String)
+            Me.New(MyCube)
+            Me.Name = MyName
+        End Sub
+
         Public Sub New(ByRef MyCube As Cube, ByVal MyName As String, ByVal MyUniqueName As String)
             ' Runs the name constructor first, then sets UniqueName, so UniqueName is assigned
             ' after Name.

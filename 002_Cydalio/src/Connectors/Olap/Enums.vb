@@ -238,6 +238,10 @@ Namespace Connectors.Olap
         ''' </summary>
         DefaultGroup = 0
         UserDefinedGroup
+        [Default] = DefaultGroup
+        Standard = DefaultGroup
+        Cube = DefaultGroup
+        Custom = UserDefinedGroup
     End Enum
 
     ''' <summary>
@@ -287,6 +291,9 @@ Namespace Connectors.Olap
         DefaultGroup = 0
         UserDefinedGroup
         QueryContext
+        Server = DefaultGroup
+        NamedSets = UserDefinedGroup
+        Session = QueryContext
     End Enum
 
     ''' <summary>
@@ -332,6 +339,11 @@ Namespace Connectors.Olap
         KPIMember_Goal
         KPIMember_Status
         KPIMember_Trend
+        All = KPIMember_All
+        Value = KPIMember_Value
+        Goal = KPIMember_Goal
+        Status = KPIMember_Status
+        Trend = KPIMember_Trend
     End Enum
 
     ''' <summary>

@@ -19,9 +19,9 @@ Public Class Hierarchies
             ObjectID = mvarObjectID
         End Get
     End Property
-    Public ReadOnly Property ObjectType() As Common.ObjectTypeEnum Implements Common.IBaseCollection.ObjectType
+    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements Common.IBaseCollection.ObjectType
         Get
-            ObjectType = Common.ObjectTypeEnum.BaseCollection
+            ObjectType = ObjectTypeEnum.BaseCollection
         End Get
     End Property
 

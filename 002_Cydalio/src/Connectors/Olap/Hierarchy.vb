@@ -9,6 +9,8 @@ Partial Public Class Hierarchy
     Private mvarLevels As Levels
     Private mvarMemberDefault As Member
     Private mvarLevelProperties As LevelProperties
+    Private mvarCalculatedMembers As CalculatedMembers
+    Private mvarCalculatedSets As CalculatedSets
     ''' <summary>
     ''' Cube, Database, Server, IsMeasureHierarchy, IsTimeHierarchy and sibling navigation all read
     ''' through this dimension, so it must not be Nothing.

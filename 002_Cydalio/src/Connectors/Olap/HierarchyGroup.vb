@@ -12,6 +12,11 @@ Namespace Connectors.Olap
 		Private mvarHierarchies As Hierarchies
 		Private mvarDimension As Dimension
 
+		Public Sub New(ByRef MyDimension As Dimension, ByVal MyName As String)
+			mvarDimension = MyDimension
+			Name = MyName
+		End Sub
+
 #End Region
 
 #Region " Properties "

@@ -10,6 +10,14 @@ Public Class KPIGroup
 
 #Region "		Constructors   "
 
+	Public Sub New(ByRef MyKPIGroups As KPIGroups, ByVal MyPath As String, ByVal MyCaption As String, ByVal MyDisplayFolder As String, ByVal MyLevelDepth As Integer)
+		mvarKPIGroups = MyKPIGroups
+		mvarKPISubGroups = New KPIGroups(MyKPIGroups.Cube)
+		Name = MyPath
+		Caption = MyCaption
+		SetProperty("DisplayFolder", GetType(String), MyDisplayFolder)
+		SetProperty("GroupLevelDepth", GetType(Integer), MyLevelDepth)
+	End Sub
 #End Region
 
 	Private mvarKPIGroups As KPIGroups

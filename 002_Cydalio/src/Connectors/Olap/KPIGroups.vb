@@ -73,7 +73,7 @@ Namespace Connectors.Olap
 
 		End Property
 
-		Public ReadOnly Property ShortTooltip() As String Implements IBaseCollection.ToolTip
+		Public ReadOnly Property ShortTooltip() As String Implements IBaseCollection.ShortTooltip
 			Get
 				Return mvarShortTooltip
 			End Get

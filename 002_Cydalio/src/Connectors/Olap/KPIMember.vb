@@ -13,6 +13,11 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        Public Sub New(ByRef MyKPI As KPI, ByVal MyType As KPIMemberTypeEnum)
+            mvarKPI = MyKPI
+            mvarType = MyType
+        End Sub
+
 #Region " Private Members "
 
         Private mvarKPI As KPI

@@ -29,7 +29,7 @@ Namespace Connectors.Olap
 #End Region
 
 #Region "Public Properties"
-        Public Overrides ReadOnly Property ObjectType() As Cydalio.Common.Enums.ObjectTypeEnum
+        Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.Level
             End Get
@@ -397,7 +397,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Public Function CreateInstance(ByVal MyGroupName As System.String, Optional ByVal MyMeasureGroupType As Cydalio.Common.Enums.MeasureGroupEnum = Cydalio.Common.Enums.MeasureGroupEnum.DefaultGroup) As Cydalio.Connectors.Olap.MeasureGroup
+        Public Function CreateInstance(ByVal MyGroupName As System.String, Optional ByVal MyMeasureGroupType As MeasureGroupEnum = MeasureGroupEnum.DefaultGroup) As Cydalio.Connectors.Olap.MeasureGroup
             ' Only adds the group to the local ServerMeasureGroups and makes no server call. Any
             ' type other than the two handled below leaves the group out of every collection.
             Dim dsnReturn As New MeasureGroup(Me, MyMeasureGroupType)

@@ -19,9 +19,9 @@ Public Class LevelProperty
     End Sub
 
 #Region "Properties"
-    Public Overrides ReadOnly Property ObjectType() As Cydalio.Common.Enumerations.ObjectTypeEnum
+    Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
         Get
-            Return Cydalio.Common.Enumerations.ObjectTypeEnum.LevelProperty
+            Return ObjectTypeEnum.LevelProperty
         End Get
     End Property
 

@@ -4,7 +4,7 @@ Partial Public Class LevelSearch
     ''' <summary>Builds the MDX statement that searches the members of a level.</summary>
     ''' <param name="myStartLevel">My start level.</param>
     ''' <param name="SearchConditions">The search conditions.</param>
-    Public Shared Function SearchMdx(ByVal myStartLevel As Level, ByRef SearchConditions As SearchConditions) As String
+    Public Overloads Shared Function SearchMdx(ByVal myStartLevel As Level, ByRef SearchConditions As SearchConditions) As String
         Dim _SearchMdx As String = String.Empty
         Dim _PropertyString As String
         Dim _CubeName As String

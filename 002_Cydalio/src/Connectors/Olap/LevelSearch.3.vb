@@ -4,7 +4,7 @@ Partial Public Class LevelSearch
     ''' <summary>
     ''' טקסט המורה על רמה זו
     ''' </summary>
-    Public Shared Function SearchMdx(ByVal myStartMember As Member, ByVal SearchConditions As SearchConditions) As String
+    Public Overloads Shared Function SearchMdx(ByVal myStartMember As Member, ByVal SearchConditions As SearchConditions) As String
         Dim j As String
         Dim fValuesExists As Boolean
 

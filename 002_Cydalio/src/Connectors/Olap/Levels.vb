@@ -39,7 +39,7 @@ Public Class Levels
         End Get
     End Property
 
-    Public Sub SetToolTip()
+    Public Sub SetToolTip() Implements IBaseCollection.SetToolTip
     End Sub
 
     ''' <summary>

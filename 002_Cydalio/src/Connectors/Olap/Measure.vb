@@ -22,6 +22,11 @@ Namespace Connectors.Olap
 
 #Region " Class Members "
         Private mvarMeasureGroup As MeasureGroup
+
+        Public Sub New(ByRef MyMeasureGroup As MeasureGroup, ByVal MyScope As MeasureScopeEnum)
+            mvarMeasureGroup = MyMeasureGroup
+            SetProperty("Scope", GetType(MeasureScopeEnum), MyScope)
+        End Sub
         Private mvarInternalMeasures As Measures
 #End Region 'Class Members
 
@@ -173,7 +178,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Public ReadOnly Property Scope() As Olap.Enumerations.MeasureScopeEnum Implements IMeasure.Scope
+        Public ReadOnly Property Scope() As MeasureScopeEnum Implements IMeasure.Scope
             Get
                 Dim fSuccess As Boolean
                 Dim oOlapProperty As OlapProperty
@@ -182,7 +187,7 @@ Namespace Connectors.Olap
 
                 fSuccess = (oOlapProperty IsNot Nothing AndAlso oOlapProperty.Value IsNot Nothing)
                 If fSuccess Then
-                    Return CType(oOlapProperty.Value, Olap.Enumerations.MeasureScopeEnum)
+                    Return CType(oOlapProperty.Value, MeasureScopeEnum)
                 Else
                     ' Without a Scope value the measure counts as a server measure, so it never
                     ' produces a WITH clause.

@@ -14,6 +14,11 @@ Public Class MeasureGroup
 
     Private mvarMeasureDisplayFolders As MeasureDisplayFolders
     Dim mvarDimensions As Dimensions
+
+    Public Sub New(ByRef MyLevel As Level, ByVal MyMeasureGroupType As MeasureGroupEnum)
+        mvarLevel = MyLevel
+        mvarMeasureGroupType = MyMeasureGroupType
+    End Sub
     ' allows access to server of current member
     Public ReadOnly Property Server() As Server
         Get

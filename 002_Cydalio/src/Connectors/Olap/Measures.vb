@@ -29,6 +29,10 @@ Public Class Measures
         mvarShortTooltip = String.empty
     End Sub
 
+    Public Sub New(ByRef MyCube As Cube)
+        Me.New()
+    End Sub
+
     Public Sub New(ByRef MyMeasureGroup As MeasureGroup)
         Me.New()
         mvarMeasureGroup = MyMeasureGroup

@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 
 
-Imports Cydalio.Connectors.Olap.OlapHelpers
+Imports Cydalio.Connectors.Olap
 
 
 Namespace Connectors.Olap
@@ -21,7 +21,7 @@ Namespace Connectors.Olap
 
 		Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
 			Get
-				Return OlapHelpers.ObjectTypeEnum.Member
+				Return ObjectTypeEnum.Member
 			End Get
 		End Property
 		Public ReadOnly Property ChildCount() As Long
@@ -65,8 +65,8 @@ Namespace Connectors.Olap
 			End Get
 		End Property
 
-		Private mvarCustomMemberProperties As OlapHelpers.MemberProperties
-		Public ReadOnly Property CustomMemberProperties() As OlapHelpers.MemberProperties
+		Private mvarCustomMemberProperties As MemberProperties
+		Public ReadOnly Property CustomMemberProperties() As MemberProperties
 			Get
 				' The collection is created on first use. AddCustomMemberProperty creates it the
 				' same way, so both paths share one collection.
@@ -101,7 +101,7 @@ Namespace Connectors.Olap
 				End If
 			End Get
 		End Property
-		Public Function GetChildrenByFilter(ByRef MySearchConditions As Cydalio.Connectors.Olap.OlapHelpers.SearchConditions, Optional ByVal MyInludeMemberProperties As Boolean = True) As Members Implements IMember.GetChildrenByFilter
+		Public Function GetChildrenByFilter(ByRef MySearchConditions As Cydalio.Connectors.Olap.SearchConditions, Optional ByVal MyInludeMemberProperties As Boolean = True) As Members Implements IMember.GetChildrenByFilter
 			Return Nothing
 		End Function
 
@@ -127,7 +127,7 @@ Namespace Connectors.Olap
 		End Property
 		Public ReadOnly Property IsPlaceholder() As Boolean
 			Get
-				Dim myProperty As OlapHelpers.OlapProperty
+				Dim myProperty As OlapProperty
 				Dim myResult As Boolean
 
 				myProperty = CType(OlapProperties.Item("IsPlaceholder"), OlapProperty)
@@ -168,7 +168,7 @@ Namespace Connectors.Olap
 				Return CType(Me.Level.UniqueName, String)
 			End Get
 		End Property
-		Public ReadOnly Property MemberProperties() As OlapHelpers.MemberProperties
+		Public ReadOnly Property MemberProperties() As MemberProperties
 			Get
 				Return Nothing
 			End Get
@@ -187,7 +187,7 @@ Namespace Connectors.Olap
 
 #Region "Methods"
 
-		Public Sub AddCustomMemberProperty(ByRef MyProperty As Cydalio.Connectors.Olap.OlapHelpers.MemberProperty)
+		Public Sub AddCustomMemberProperty(ByRef MyProperty As Cydalio.Connectors.Olap.MemberProperty)
 			Dim myBool As Boolean
 			myBool = mvarCustomMemberProperties Is Nothing
 			If myBool = True Then
@@ -258,11 +258,11 @@ Namespace Connectors.Olap
 
 		Public Property ServerMember() As Object
 			Get
-				Dim myProperty As OlapHelpers.OlapProperty
+				Dim myProperty As OlapProperty
 				Dim myResult As Boolean
 
 				'If custom property exists get its value 
-				myProperty = CType(OlapProperties.Item("ServerMember"), OlapHelpers.OlapProperty)
+				myProperty = CType(OlapProperties.Item("ServerMember"), OlapProperty)
 				myResult = myProperty Is Nothing = False AndAlso myProperty.Value Is Nothing = False
 				If myResult = True Then
 					' Returns the raw stored object, or Nothing when none was set.

@@ -3,7 +3,7 @@ Imports Cydalio.Common
 Imports Cydalio.Common.Strings
 Namespace Connectors.Olap
 Public Class MemberProperty
-    Inherits Cydalio.Common.BaseObject
+    Inherits BaseObject
 
 #Region " Member Variables "
 
@@ -74,7 +74,7 @@ Public Class MemberProperties
         End Get
     End Property
 
-    Public ReadOnly Property ObjectType() As Cydalio.Common.ObjectTypeEnum Implements Cydalio.Common.IBaseCollection.ObjectType
+    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements Cydalio.Common.IBaseCollection.ObjectType
         Get
             Return ObjectTypeEnum.BaseCollection
         End Get
@@ -96,7 +96,7 @@ Public Class MemberProperties
 
 #Region " Methods "
 
-    Public Sub SetToolTip()
+    Public Sub SetToolTip() Implements IBaseCollection.SetToolTip
 
     End Sub
 

@@ -14,9 +14,9 @@ Public Class NamedSet
         Me.mvarNamedSetGroup = MyNamedSetGroup
     End Sub
 
-    Public Overrides ReadOnly Property ObjectType() As Cydalio.Common.Constants.ObjectTypeEnum
+    Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
         Get
-            Return Cydalio.Common.Constants.ObjectTypeEnum.NamedSet
+            Return ObjectTypeEnum.NamedSet
         End Get
     End Property
     Public ReadOnly Property [Cube]() As Cube Implements INamedSet.Cube

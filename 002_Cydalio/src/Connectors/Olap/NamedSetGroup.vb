@@ -17,6 +17,10 @@ Namespace Connectors.Olap
 
 #Region "Construcvtors and destructors"
 
+        Public Sub New(ByRef MyCube As Cube, ByVal MyType As NamedSetGroupEnum)
+            mvarCube = MyCube
+            mvarType = MyType
+        End Sub
 
 #End Region
 

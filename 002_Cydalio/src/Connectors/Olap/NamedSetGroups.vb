@@ -48,7 +48,7 @@ Namespace Connectors.Olap
 
 #Region "Properties"
 
-        Public ReadOnly Property Cube() As Cube Implements IBaseCollection.Cube
+        Public ReadOnly Property Cube() As Cube
             Get
                 Return mvarCube
             End Get
@@ -67,7 +67,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Public ReadOnly Property LongTooltip() As String Implements IBaseCollection.Tooltip
+        Public ReadOnly Property LongTooltip() As String Implements IBaseCollection.LongTooltip
             Get
                 Return String.Empty
             End Get
@@ -83,7 +83,7 @@ Namespace Connectors.Olap
 
 #Region "Public methods"
 
-        Public Sub SetToolTip()
+        Public Sub SetToolTip() Implements IBaseCollection.SetToolTip
 
         End Sub
 
@@ -112,7 +112,7 @@ Namespace Connectors.Olap
 
 
         Public Overloads Function Add(ByVal MyCategory As NamedSetGroup, ByVal MyCheck As Boolean) _
-            As Integer Implements IBaseCollection.Add
+            As Integer
 
             Dim result As Integer
             Dim mustAdd, mustCheck As Boolean
@@ -142,7 +142,7 @@ Namespace Connectors.Olap
         End Function 'Add
 
 
-        Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean Implements IBaseCollection.CheckingExistingItem
+        Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean
 
             CheckingExistingItem = False
 

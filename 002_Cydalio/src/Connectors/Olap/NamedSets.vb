@@ -44,7 +44,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Sub SetToolTip()
+        Sub SetToolTip() Implements IBaseCollection.SetToolTip
 
         End Sub
 #End Region

@@ -156,6 +156,12 @@ Namespace Connectors.Olap
         PercentInSeries                'ctCalcPercentInSeries    =10
         ' Calculates the ranking of the cell
         Rank                        'ctCalcRank               =11
+        Custom = Normal
+        Percent = PercentToParent
+        Delta = DifferenceSimple
+        Growth = DifferencePercent
+        Index = DifferenceIndex
+        PercentOfTotal = PercentInSet
     End Enum
     ''' <summary>
     ''' Server 0 and UserDefined 1 use the same numbers as FunctionGroupTypeEnum.

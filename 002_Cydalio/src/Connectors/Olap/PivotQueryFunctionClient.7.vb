@@ -9,7 +9,6 @@ Namespace Connectors.Olap
 Partial Public Class PivotQueryFunctionClient
     Implements IPivotQueryFunctionClient
 
-    Private mvarPivotQueryFunctionGroups As PivotQueryFunctionGroups
 
 #Region "Query Functions"
 

@@ -144,6 +144,7 @@ Namespace Connectors.Olap
         Public MustOverride Sub Connect(ByVal MyConnectionString As String, ByRef MyErrorInfo As Cydalio.Common.ErrorInfo.ApplicationError) Implements IServer.Connect
         Public MustOverride Sub Disconnect(Optional ByVal MyClear As Boolean = False) Implements IServer.Disconnect
         Public MustOverride ReadOnly Property IsLocalCube As Boolean
+        Public MustOverride ReadOnly Property ActiveConnectionString As String
         Protected MustOverride Sub RefreshConnection()
         Protected MustOverride Function GetLargeLevelTreshold() As Integer
         Protected MustOverride Sub SetConnectionString()

@@ -30,7 +30,7 @@ Public Class Servers
         End Get
     End Property
 
-    Public ReadOnly Property ObjectType() As Cydalio.Common.Constants.ObjectTypeEnum Implements IBaseCollection.ObjectType
+    Public ReadOnly Property ObjectType() As ObjectTypeEnum Implements IBaseCollection.ObjectType
         Get
             Return ObjectTypeEnum.BaseCollection
         End Get

@@ -27,6 +27,23 @@ Namespace Connectors.Olap
         ''' </summary>
         ''' <remarks></remarks>
         Populate
+        Create
+        List
+        MeasureGroups
+        CreateMeasureGroup
+        EditMeasureGroup
+        RemoveMeasureGroup
+        AddMeasure
+        EditMeasure
+        RemoveMeasure
+        AddMeasureToMeasureGroup
+        RemoveMeasureFromMeasureGroup
+        LoadMeasuresForMeasureGroup
+        GetCalculatedMembers
+        NamedSetGroups
+        AddNamedSetGroup
+        EditNamedSetGroup
+        RemoveNamedSetGroup
     End Enum
 
 

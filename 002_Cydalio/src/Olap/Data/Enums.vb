@@ -544,6 +544,8 @@ Public Enum PivotAxisIndex
     AxisIndexSections = 3
     AxisIndexChapters = 4
     AxisIndexSubcube = 100
+    AxisIndex0 = AxisIndexColumn
+    AxisIndex1 = AxisIndexRow
 End Enum
 
 ''' <summary>

@@ -35,7 +35,7 @@ Public Class IconSetFormattingRule
     ''' missing or empty, Exit Function returns False but leaves the fields read before it changed
     ''' and the rest at their earlier values.
     ''' </summary>
-    Function ParserXMLNode(ByVal MySourceNode As Xml.XmlNode) As Boolean
+    Function ParserXMLNode(ByVal MySourceNode As XmlNode) As Boolean
         Try
             Dim MyNode As XmlNode = Nothing
 

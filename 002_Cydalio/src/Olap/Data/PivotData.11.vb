@@ -1,7 +1,6 @@
 Imports Cydalio.Olap.OlapEnum
 Imports Cydalio.Olap.Definitions
 Imports System.Drawing
-Imports Cydalio.Olap.Data.IPivotData
 
 Namespace Olap.Data
 Partial Public Class PivotData

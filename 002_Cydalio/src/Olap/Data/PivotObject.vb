@@ -8,7 +8,7 @@ Namespace Olap.Data
 
         Dim mvarValue As String = ""
         Dim mvarKey As String
-        Dim mvarTableAxisIndex As Cydalio.Olap.Cube.PivotAxis.PivotAxisIndex
+        Dim mvarTableAxisIndex As PivotAxisIndex
 
         ''' <summary>
         ''' Every item starts with a generated key and an undefined axis, and Value starts as an
@@ -64,7 +64,7 @@ Namespace Olap.Data
 
         Inherits List(Of PivotObject)
 
-        Dim mvarTableAxisIndex As Cydalio.Olap.Cube.PivotAxis.PivotAxisIndex
+        Dim mvarTableAxisIndex As PivotAxisIndex
         Dim mvarIsItemPresent As Boolean
 
 

@@ -10,8 +10,6 @@ Namespace Olap.Data
 Partial Public Class StaticCell
     Implements IStaticMember
 
-    Public DT As DbType
-    Public CV As Object
 
 
     ''' <summary>
