@@ -6,6 +6,10 @@ Public Class OlapServer
     Inherits BaseObject
     Implements IOlapServer
 
+    Friend Sub New(ByVal MyRepository As IRepository)
+        MyBase.New(MyRepository)
+    End Sub
+
     Private mvarConnectionString As String
     ''' <summary>
     ''' Reading never yields Nothing. A Nothing value is replaced by String.Empty in the field

@@ -13,6 +13,12 @@ Public Class Report
   Private mvarCommand As String
   Private mvarIsValid As Boolean
 
+  Friend Sub New(ByVal MyReportGroup As ReportGroup, ByVal MyReportGUID As Object)
+    MyBase.New(MyReportGroup.Repository, MyReportGUID)
+    mvarReportGroup = MyReportGroup
+    mvarIsValid = True
+  End Sub
+
   Public Property Command() As String Implements IReport.Command
     Get
       Dim nullValue As Boolean

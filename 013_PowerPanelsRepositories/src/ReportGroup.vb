@@ -16,6 +16,15 @@ Partial Public Class ReportGroup
     Private mvarIsValid As Boolean
 
     ''' <summary>
+    ''' A root group has no parent (Nothing).
+    ''' </summary>
+    Friend Sub New(ByVal MyRepository As PowerPanelsRepository, ByVal MyParent As ReportGroup, ByVal MyGroupGUID As Object)
+        MyBase.New(MyRepository, MyGroupGUID)
+        mvarParent = MyParent
+        mvarIsValid = True
+    End Sub
+
+    ''' <summary>
     ''' Clearing is enough to force a reload, because both collection getters query the database
     ''' whenever their collection is empty. Child objects already handed out keep their old
     ''' data.

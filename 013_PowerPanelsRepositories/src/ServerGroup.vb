@@ -8,6 +8,10 @@ Public NotInheritable Class ServerGroup
     Implements IServerGroup
     Implements ISecurity
 
+    Friend Sub New(ByVal MyRepository As IRepository, ByVal MyGroupGUID As Object)
+        MyBase.New(MyRepository, MyGroupGUID)
+    End Sub
+
     Private mvarCanBeChanged As Boolean
     Public Property CanBeChanged As Boolean Implements ISecurity.CanBeChanged
         Get

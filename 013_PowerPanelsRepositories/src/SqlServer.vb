@@ -5,6 +5,10 @@ Public Class SqlServer
     Inherits BaseObject
     Implements ISqlServer
 
+    Friend Sub New(ByVal MyRepository As IRepository)
+        MyBase.New(MyRepository)
+    End Sub
+
     Private mvarConnectionString As String
     ''' <summary>
     ''' Never returns Nothing. A Nothing or empty value reads back as String.Empty, and the

@@ -151,6 +151,27 @@ Public Class User
         End Set
     End Property
 
+    ''' <summary>
+    ''' The logon name, as the repository's loaders set it.
+    ''' </summary>
+    Public Property ObjectName() As String
+        Get
+            Return LogonName
+        End Get
+        Friend Set(ByVal value As String)
+            LogonName = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The text of UserGUID, by which Users finds a user.
+    ''' </summary>
+    Friend ReadOnly Property Key() As String
+        Get
+            Return mvarUserGUID.ToString
+        End Get
+    End Property
+
     Public Property SystemAccount() As String
         Get
             If String.IsNullOrEmpty(mvarSystemAccount) Then

@@ -96,6 +96,18 @@ Public Class UserGroup
     End Property
     Private mvarGroupName As String
 
+    ''' <summary>
+    ''' The group's name, as the repository's loaders set it.
+    ''' </summary>
+    Public Property ObjectName() As String
+        Get
+            Return GroupName
+        End Get
+        Friend Set(ByVal value As String)
+            GroupName = value
+        End Set
+    End Property
+
     Public ReadOnly Property Repository() As PowerPanelsRepository
         Get
             Return mvarRepository
@@ -139,8 +151,8 @@ Public Class UserGroup
                             If blnExecuted Then
                                 For Each dt In objReturn.DataTable.Rows
                                     mobjGroup = Me
-                                    objUser = New User(mobjGroup, dt.Item(0))
-                                    objUser.LogonName = CStr(dt.Item(1))
+                                    objUser = New User(mobjGroup, CType(dt.Item(0), Guid))
+                                    CType(objUser, IUser).LogonName = CStr(dt.Item(1))
                                     objUser.AdministratorStatus = CBool(dt.Item(2))
                                     objUser.Description = CStr(dt.Item(5))
                                     objUser.Enabled = CBool(dt.Item(6))

@@ -3,8 +3,8 @@ Public Class Users
 
   Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean
     If Me.Count <= 0 Then Return False
-    For Each item In Me
-      If item.Key.ToUpper().Equals(Key.ToUpper()) Then
+    For Each MyItem As User In Me
+      If MyItem.Key.ToUpper().Equals(Key.ToUpper()) Then
         Return True
       End If
     Next
