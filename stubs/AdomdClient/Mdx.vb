@@ -3,7 +3,8 @@
 ' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES and CELL PROPERTIES (read, not used), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
 ' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember, ranges (a:b), CrossJoin
-' or *, Generate, and the functions listed in Call.
+' or *, Generate, Filter (comparisons, IS, AND/OR/NOT, + - * /, .Name/.Caption/.UniqueName) and the
+' functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
 ' Anything else raises AdomdErrorResponseException.
 Imports System.Globalization
@@ -255,7 +256,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Dim all = coordinates.Concat(slice).ToList()
                 Dim measureMember = all.LastOrDefault(Function(m) m.Measure IsNot Nothing)
                 Dim measure = If(measureMember Is Nothing, Cube.MeasureList(0), measureMember.Measure)
-                Dim filters = all.Where(Function(m) m.Measure Is Nothing AndAlso m.Type <> MemberTypeEnum.All).ToList()
+                Dim filters = all.Where(Function(m) m.Measure Is Nothing).ToList()
                 For Each row In Cube.Facts
                     Dim value As Double
                     If row.Values.TryGetValue(measure, value) AndAlso
@@ -396,6 +397,9 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             ElseIf IsWord("GENERATE") AndAlso Peek(1).Text = "(" Then
                 Pos += 2
                 result = Generate()
+            ElseIf IsWord("FILTER") AndAlso Peek(1).Text = "(" Then
+                Pos += 2
+                result = Filter()
             ElseIf Peek.Kind = Kind.Word AndAlso Peek(1).Kind = Kind.Sym AndAlso Peek(1).Text = "(" Then
                 Dim name = Peek.Text.ToUpperInvariant()
                 Pos += 2
@@ -423,30 +427,147 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private Function Generate() As List(Of Member())
             Dim source = ToSet(ParseArgument())
             Expect(",")
+            Dim result = ForEachTuple(source, Function() ToSet(ParseArgument())).SelectMany(Function(s) s).ToList()
+            Dim all = Accept(",") AndAlso Accept("ALL")
+            Expect(")")
+            Return If(all, result, result.GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList())
+        End Function
+
+        ''' <summary>Filter(set, condition): the tuples for which the condition holds.</summary>
+        Private Function Filter() As List(Of Member())
+            Dim source = ToSet(ParseArgument())
+            Expect(",")
+            Dim holds = ForEachTuple(source, Function() Truth(ParseCondition()))
+            Expect(")")
+            Return source.Where(Function(t, i) holds(i)).ToList()
+        End Function
+
+        ''' <summary>Reads the argument at Pos once for each tuple, its members being the current
+        ''' members, then steps over the argument.</summary>
+        Private Function ForEachTuple(Of T)(source As List(Of Member()), read As Func(Of T)) As List(Of T)
             Dim start = Pos
             Dim saved = Current
-            Dim result As New List(Of Member())
-            For Each t In source
+            Dim results As New List(Of T)
+            For Each tuple In source
                 Current = New Dictionary(Of Hierarchy, Member)(saved)
-                For Each m In t
+                For Each m In tuple
                     Current(m.Hierarchy) = m
                 Next
                 Pos = start
-                result.AddRange(ToSet(ParseArgument()))
+                results.Add(read())
             Next
             Current = saved
             Pos = start
             Dim depth = 0
             While depth > 0 OrElse Not (IsSym(",") OrElse IsSym(")"))
-                If Peek.Kind = Kind.End Then Fail("Generate is not closed")
+                If Peek.Kind = Kind.End Then Fail("a function is not closed")
                 If IsSym("(") OrElse IsSym("{") Then depth += 1
                 If IsSym(")") OrElse IsSym("}") Then depth -= 1
                 Pos += 1
             End While
-            Dim all = Accept(",") AndAlso Accept("ALL")
-            Expect(")")
-            Return If(all, result, result.GroupBy(AddressOf Key).Select(Function(g) g.First()).ToList())
+            Return results
         End Function
+
+#Region " Conditions "
+        Private Function ParseCondition() As Object
+            Dim result = ParseAnd()
+            While Accept("OR")
+                Dim other = ParseAnd()
+                result = Truth(result) OrElse Truth(other)
+            End While
+            Return result
+        End Function
+
+        Private Function ParseAnd() As Object
+            Dim result = ParseNot()
+            While Accept("AND")
+                Dim other = ParseNot()
+                result = Truth(result) AndAlso Truth(other)
+            End While
+            Return result
+        End Function
+
+        Private Function ParseNot() As Object
+            If Accept("NOT") Then Return Not Truth(ParseNot())
+            Dim left = ParseSum()
+            For Each op In {"<=", ">=", "<>", "=", "<", ">", "IS"}
+                If (op = "IS" AndAlso IsWord(op)) OrElse (op.Length = 2 AndAlso IsSym(op(0)) AndAlso Peek(1).Text = op(1)) OrElse (op.Length = 1 AndAlso IsSym(op)) Then
+                    Pos += If(op.Length = 2 AndAlso op <> "IS", 2, 1)
+                    Dim right = ParseSum()
+                    If op = "IS" Then Return ToMember(left).UniqueName = ToMember(right).UniqueName
+                    Dim order As Integer
+                    If TypeOf left Is String OrElse TypeOf right Is String Then
+                        order = String.Compare(Convert.ToString(left), Convert.ToString(right), StringComparison.OrdinalIgnoreCase)
+                    Else
+                        order = NumberOf(left).CompareTo(NumberOf(right))
+                    End If
+                    Select Case op
+                        Case "=" : Return order = 0
+                        Case "<>" : Return order <> 0
+                        Case "<" : Return order < 0
+                        Case ">" : Return order > 0
+                        Case "<=" : Return order <= 0
+                        Case Else : Return order >= 0
+                    End Select
+                End If
+            Next
+            Return left
+        End Function
+
+        Private Function ParseSum() As Object
+            Dim result = ParseProduct()
+            While IsSym("+") OrElse IsSym("-")
+                Dim plus = Accept("+")
+                If Not plus Then Pos += 1
+                Dim other = NumberOf(ParseProduct())
+                result = NumberOf(result) + If(plus, other, -other)
+            End While
+            Return result
+        End Function
+
+        Private Function ParseProduct() As Object
+            Dim result = ParseFactor()
+            While IsSym("*") OrElse IsSym("/")
+                Dim times = Accept("*")
+                If Not times Then Pos += 1
+                Dim other = NumberOf(ParseFactor())
+                result = If(times, NumberOf(result) * other, NumberOf(result) / other)
+            End While
+            Return result
+        End Function
+
+        ''' <summary>A number, a string, a condition in parentheses, or a member or tuple standing for
+        ''' the value of its cell under the current members.</summary>
+        Private Function ParseFactor() As Object
+            If Accept("-") Then Return -NumberOf(ParseFactor())
+            If IsSym("(") Then
+                Dim start = Pos
+                Pos += 1
+                Dim inner = ParseCondition()
+                If Accept(")") Then Return inner
+                Pos = start
+            End If
+            Return ParsePrimary()
+        End Function
+
+        Private Shared Function Truth(value As Object) As Boolean
+            If TypeOf value Is Boolean Then Return CBool(value)
+            Fail("a condition expected")
+            Return False
+        End Function
+
+        ''' <summary>A number as it is; a member or tuple as its cell's value under the current members,
+        ''' an empty cell counting 0.</summary>
+        Private Function NumberOf(value As Object) As Double
+            If TypeOf value Is Double Then Return CDbl(value)
+            If TypeOf value Is Boolean OrElse TypeOf value Is String Then Fail("a number expected")
+            Dim members = ToSet(value).FirstOrDefault()
+            If members Is Nothing Then Return 0
+            Dim coordinates = Current.Where(Function(c) Not members.Any(Function(m) m.Hierarchy Is c.Key)).Select(Function(c) c.Value).Concat(members)
+            Dim cell = CellValue(coordinates)
+            Return If(cell Is Nothing, 0, CDbl(cell))
+        End Function
+#End Region
 
         Private Function ParseArgument() As Object
             Dim start = Pos
@@ -541,7 +662,10 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Case "SIBLINGS"
                         Dim m = ToMember(current)
                         current = Singles(If(m.ParentMember Is Nothing, m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level), m.ParentMember.Kids))
-                    Case "LEVEL" : current = ToMember(current).Level
+                    Case "LEVEL" : current = If(TypeOf current Is Level, current, ToMember(current).Level)
+                    Case "NAME", "CAPTION", "UNIQUENAME"
+                        Dim named = If(TypeOf current Is MetadataObject, DirectCast(current, MetadataObject), ToMember(current))
+                        Return If(word = "NAME", named.Name, If(word = "CAPTION", named.Caption, named.UniqueName))
                     Case Else : Fail("." & word & " is not supported")
                 End Select
                 If current Is Nothing Then current = New List(Of Member())
@@ -611,9 +735,17 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Dim ordered = tuples.OrderBy(Function(t) Numeric(t, args(1))).ToList()
                     If args.Count > 2 AndAlso CStr(args(2)).EndsWith("DESC") Then ordered = tuples.OrderByDescending(Function(t) Numeric(t, args(1))).ToList()
                     Return ordered
-                Case "DRILLDOWNMEMBER"
+                Case "DRILLDOWNMEMBER", "DRILLDOWNMEMBERTOP", "DRILLDOWNMEMBERBOTTOM"
                     Dim targets = ToSet(args(1)).Select(Function(t) t(0)).ToList()
-                    Return DrillDown(ToSet(args(0)), Function(m) targets.Any(Function(x) x.UniqueName = m.UniqueName))
+                    Dim drilled = DrillDown(ToSet(args(0)), Function(m) targets.Any(Function(x) x.UniqueName = m.UniqueName))
+                    If name = "DRILLDOWNMEMBER" Then Return drilled
+                    ' Of each drilled member's children, only the count best (or worst) by the expression stay.
+                    Dim kept = drilled.Where(Function(t) t(0).ParentMember IsNot Nothing AndAlso targets.Any(Function(x) x.UniqueName = t(0).ParentMember.UniqueName)).
+                        GroupBy(Function(t) t(0).ParentMember).
+                        SelectMany(Function(g) If(name.EndsWith("TOP"), g.OrderByDescending(Function(t) Numeric(t, args(3))), g.OrderBy(Function(t) Numeric(t, args(3)))).Take(CInt(args(2)))).ToList()
+                    Return drilled.Where(Function(t) t(0).ParentMember Is Nothing OrElse Not targets.Any(Function(x) x.UniqueName = t(0).ParentMember.UniqueName) OrElse kept.Contains(t)).ToList()
+                Case "VISUALTOTALS"
+                    Return VisualTotals(ToSet(args(0)))
                 Case "DRILLDOWNLEVEL"
                     Dim tuples = ToSet(args(0))
                     If tuples.Count = 0 Then Return tuples
@@ -656,6 +788,15 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Next
             Next
             Return result
+        End Function
+
+        ''' <summary>The set with each member that has descendants in the set replaced by a copy that
+        ''' sums only those descendants.</summary>
+        Private Shared Function VisualTotals(tuples As List(Of Member())) As List(Of Member())
+            Return tuples.Select(Function(t) t.Select(Function(m, j)
+                                                         Dim shown = tuples.Select(Function(o) o(j)).Where(Function(o) o IsNot m AndAlso o.UniqueName <> m.UniqueName AndAlso m.IsAncestorOrSelfOf(o)).ToList()
+                                                         Return If(shown.Count = 0, m, m.Totalling(shown))
+                                                     End Function).ToArray()).ToList()
         End Function
 
         ''' <summary>Each tuple, followed by its first member's children when that member is chosen and
@@ -720,6 +861,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         End Function
 
         Private Function ToMember(value As Object) As Member
+            If TypeOf value Is Level Then Fail("a member expected where a level stands")
             If TypeOf value Is Member Then Return DirectCast(value, Member)
             If TypeOf value Is Hierarchy Then Return DirectCast(value, Hierarchy).Root
             If TypeOf value Is Dimension Then Return DirectCast(value, Dimension).HierarchyList(0).Root

@@ -659,6 +659,13 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return False
         End Function
 
+        ''' <summary>A copy whose cells sum only the fact rows under the given descendants (VisualTotals).</summary>
+        Friend Function Totalling(descendants As IEnumerable(Of Member)) As Member
+            Dim copy = DirectCast(MemberwiseClone(), Member)
+            copy.mLeafKeys = New HashSet(Of String)(descendants.SelectMany(Function(d) d.LeafKeys), StringComparer.OrdinalIgnoreCase)
+            Return copy
+        End Function
+
         ''' <summary>A copy for one position of a cell set, carrying that position's flags.</summary>
         Friend Function OnPosition(drilled As Boolean, sameParent As Boolean) As Member
             Dim copy = DirectCast(MemberwiseClone(), Member)
