@@ -20,94 +20,81 @@ Partial Public Class Distribution
             Case DistributionTypeEnum.Bernoulli
                 ' CInt and CLng round half to even, so a parameter of 2.5 becomes 2 and 3.5
                 ' becomes 4. The same applies wherever a parameter is converted below.
-                Return BernoulliDistributionCharacteristicValues(CInt(Parameters(0)))
+                Return BernoulliCV(CInt(Parameters(0)))
             Case DistributionTypeEnum.Beta
-                Return BetaDistributionCharacteristicValues(Location, Scale, Parameters(0), Parameters(1))
+                Return BetaCV(Location, Scale, Parameters(0), Parameters(1))
             Case DistributionTypeEnum.Binomial
-                Return BinomialDistributionCharacteristicValues(Parameters(0), CLng(Parameters(1)))
+                Return BinomialCV(Parameters(0), CLng(Parameters(1)))
             Case DistributionTypeEnum.Bradford
-                Return BradfordDistributionCharacteristicValues(Location, Scale, Parameters(0))
+                Return BradfordCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.Burr
-                Return BurrCharacteristicValues(Location, Scale, Parameters(0), Parameters(1))
+                Return BurrCV(Location, Scale, Parameters(0), Parameters(1))
             Case DistributionTypeEnum.Cauchy
-                Return CauchyDistributionCharacteristicValues(Location, Scale)
+                Return CauchyCV(Location, Scale)
             Case DistributionTypeEnum.Chi
-                Return ChiDistributionCharacteristicValues(Location, Scale, Parameters(0))
+                Return ChiCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.Cosine
-                Return CosineDistributionCharacteristicValues(Location, Scale)
+                Return CosineCV(Location, Scale)
             Case DistributionTypeEnum.DoubleGamma
-                Return DoubleGammaDistributionCharacteristicValues(Location, Scale, Parameters(0))
-            Case DistributionTypeEnum.Erlang
-                Return ErlangDistributionCharacteristicValues(Location, Scale, CInt(Parameters(0)))
+                Return DoubleGammaCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.Exponential
-                Return ExponentialDistributionCharacteristicValues(Location, Scale)
+                Return ExponentialCV(Location, Scale)
             Case DistributionTypeEnum.ExtremeLB
-                Return ExtremeLBCharacteristicValues(Location, Scale, Parameters(0))
+                Return ExtremeLBCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.ExtremeValue
-                Return ExtremeValueCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.F_Distribution
-                Return F_DistributionCharacteristicValues(CInt(Parameters(0)), CInt(Parameters(1)))
+                Return ExtremeValueCV(Location, Scale)
+            Case DistributionTypeEnum.F
+                Return FCV(CInt(Parameters(0)), CInt(Parameters(1)))
             Case DistributionTypeEnum.Fisk
-                Return FiskDistributionCharacteristicValues(Location, Scale, Parameters(0))
+                Return FiskCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.FoldedNormal
-                Return FoldedNormalCharacteristicValues(Location, Scale)
+                Return FoldedNormalCV(Location, Scale)
             Case DistributionTypeEnum.Gamma
-                Return GammaDistributionCharacteristicValues(Location, Scale, Parameters(0))
-            Case DistributionTypeEnum.Histogram
-            Case DistributionTypeEnum.GEV
-                Return GEVCharacteristicValues(Location, Scale, Parameters(0))
+                Return GammaCV(Location, Scale, Parameters(0))
             Case DistributionTypeEnum.Geometric
-                Return GeometricDistributionCharacteristicValues(Parameters(0))
-            Case DistributionTypeEnum.Gumbel
-                Return GumbelDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.Halfnormal
-                Return HalfnormalDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.Hyperbolic
-                Return HyperbolicDistributionCharacteristicValues(Location, Scale)
+                Return GeometricCV(Parameters(0))
+            Case DistributionTypeEnum.HalfNormal
+                Return HalfNormalCV(Location, Scale)
+            Case DistributionTypeEnum.HyperbolicSecant
+                Return HyperbolicSecantCV(Location, Scale)
             Case DistributionTypeEnum.Laplace
-                Return LaplaceDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.Levy
-                Return LevyDistributionCharacteristicValues(Location, Scale)
+                Return LaplaceCV(Location, Scale)
             Case DistributionTypeEnum.Logistic
-                Return LogisticDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.LogLogistic
-                Return LogLogisticDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.LogGamma
-                Return LogGammaDistributionCharacteristicValues(Location, Scale, Parameters(0))
+                Return LogisticCV(Location, Scale)
             Case DistributionTypeEnum.LogNormal
-                Return LogNormalDistributionCharacteristicValues(Location, Scale)
+                Return LogNormalCV(Location, Scale)
             Case DistributionTypeEnum.Normal
-                Return NormalDistributionCharacteristicValues(Location, Scale)
+                Return NormalCV(Location, Scale)
             Case DistributionTypeEnum.Poisson
-                Return PoissonDistributionCharacteristicValues(Parameters(0))
+                Return PoissonCV(Parameters(0))
             Case DistributionTypeEnum.Rayleigh
-                Return RayleighDistributionCharacteristicValues(Scale)
+                Return RayleighCV(Scale)
             Case DistributionTypeEnum.Reciprocal
-                Return ReciprocalDistributionCharacteristicValues(Location, Scale)
+                Return ReciprocalCV(Location, Scale)
             Case DistributionTypeEnum.Pareto
-                Return ParetoDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.Uniform
-                Return UniformDistributionCharacteristicValues(Location, Scale)
-            Case DistributionTypeEnum.Student_tDistribution
-                Return Student_tDistributionCharacteristicValues(Location, Scale, CInt(Parameters(0)))
+                Return ParetoCV(Location, Scale)
+            Case DistributionTypeEnum.Rectangular
+                Return RectangularCV(Location, Scale)
+            Case DistributionTypeEnum.StudentT
+                Return StudentTCV(Location, Scale, CInt(Parameters(0)))
             Case DistributionTypeEnum.Triangular
-                Return TriangularDistributionCharacteristicValues(Location, Scale, Parameters(0))
-            Case DistributionTypeEnum.Weibull
-                Return WeibullCharacteristicValues(Location, Scale, Parameters(0))
+                Return TriangularCV(Location, Scale, Parameters(0))
+            Case DistributionTypeEnum.Weinbull
+                Return WeinbullCV(Location, Scale, Parameters(0))
             End Select
     End Function
 
 #Region "Distribution PDF Functions"
     Public Shared Function BernoulliPDF(ByVal X As Long, ByVal NumberOfTrials As Integer) As Double
-        Return CombinationAlternative(X, NumberOfTrials)
+        Return Probability.Combination(X, NumberOfTrials)
     End Function
 
     Public Shared Function BetaPDF(ByVal X As Double, ByVal Location As Double, ByVal Scale As Double, Shape1 As Double, ByVal Shape2 As Double) As Double
         Dim t As Double
         Dim GammaTerm As Double
         Dim PreFactor As Double
-        t = GammaFunction(Shape1 + Shape2)
-        GammaTerm = GammaFunction(Shape1) * GammaFunction(Shape2) * (Scale - Location) ^ (Shape1 + Shape2 - 1)
+        t = SpecialFunctions.Gamma(Shape1 + Shape2)
+        GammaTerm = SpecialFunctions.Gamma(Shape1) * SpecialFunctions.Gamma(Shape2) * (Scale - Location) ^ (Shape1 + Shape2 - 1)
         ' "^" maps to a real power, so X below Location (or above Scale) with a non-integer
         ' exponent yields NaN, not zero. Scale acts as the upper bound of the support here.
         PreFactor = (X - Location) ^ (Shape1 - 1) * (Scale - X) ^ (Shape2 - 1)
@@ -120,7 +107,7 @@ Partial Public Class Distribution
         Dim PostSuccesses As Double
         ' The value raised to X on the next line is the per-trial success probability, and
         ' TargetSuccesses is the trial count in the combination.
-        Pre = CombinationAlternative(TargetSuccesses, X)
+        Pre = Probability.Combination(TargetSuccesses, X)
         PostTrials = NumberOfTrials ^ X
         PostSuccesses = (1 - NumberOfTrials) ^ (TargetSuccesses - X)
         Return Pre * PostTrials * PostSuccesses
@@ -167,7 +154,7 @@ Partial Public Class Distribution
         Dim TermExponent As Double
         Dim Post As Double
         ' Pre is the normalising denominator, so the result is Post / Pre, not a product.
-        Pre = Scale * GammaFunction(DegreesOfFreedom / 2) * 2 ^ (DegreesOfFreedom / 2 - 1)
+        Pre = Scale * SpecialFunctions.Gamma(DegreesOfFreedom / 2) * 2 ^ (DegreesOfFreedom / 2 - 1)
         Term = (X - Location) / Scale
         TermExponent = -0.5 * (Term ^ 2)
         Post = Term ^ (DegreesOfFreedom - 1) * Exp(TermExponent)
@@ -186,7 +173,7 @@ Partial Public Class Distribution
         Dim Term As Double
         Dim TermExponent As Double
         Dim Post As Double
-        Pre = 1 / (2 * Scale * GammaFunction(Shape))
+        Pre = 1 / (2 * Scale * SpecialFunctions.Gamma(Shape))
         Term = Abs(((X - Location) / Scale) ^ (Shape - 1))
         ' The exponent uses the absolute distance from Location, so the decay is the same on both
         ' sides.
@@ -240,9 +227,9 @@ Partial Public Class Distribution
         Dim Post As Double
         Dim Term As Double
         Pre = DegreesOfFreedomA ^ (DegreesOfFreedomA / 2) * DegreesOfFreedomB ^ (DegreesOfFreedomB / 2)
-        Pre *= GammaFunction((DegreesOfFreedomA + DegreesOfFreedomB) / 2)
+        Pre *= SpecialFunctions.Gamma((DegreesOfFreedomA + DegreesOfFreedomB) / 2)
         Pre *= X ^ (DegreesOfFreedomA / 2 - 1)
-        Term = GammaFunction(DegreesOfFreedomA / 2) * GammaFunction(DegreesOfFreedomB / 2)
+        Term = SpecialFunctions.Gamma(DegreesOfFreedomA / 2) * SpecialFunctions.Gamma(DegreesOfFreedomB / 2)
         Term *= (X * DegreesOfFreedomA + DegreesOfFreedomB) ^ ((DegreesOfFreedomA + DegreesOfFreedomB) / 2)
         Post = Pre / Term
         Return Post
@@ -276,7 +263,7 @@ Partial Public Class Distribution
         Dim Pre As Double
         Dim PostTerm As Double
         Dim Post As Double
-        GammaTerm = Scale * GammaFunction(Shape)
+        GammaTerm = Scale * SpecialFunctions.Gamma(Shape)
         Pre = 1 / GammaTerm
         ' PostTerm is reused: first the scaled distance, then that distance raised to Shape - 1.
         PostTerm = (X - Location) / Scale

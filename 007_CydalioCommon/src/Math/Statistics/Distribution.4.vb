@@ -11,10 +11,10 @@ Partial Public Class Distribution
         positiveShape = Shape > 0
         If positiveShape Then
             expression = Location * Shape
-            expression *= Pow(X * Location, Scale * Shape - 1)
-            scaleFunction = GammaFunc(Scale)
-            left = -Pow(Location * X, Shape)
-            constant = expression / scaleFunction * Exp(left)
+            expression *= System.Math.Pow(X * Location, Scale * Shape - 1)
+            scaleFunction = SpecialFunctions.Gamma(Scale)
+            left = -System.Math.Pow(Location * X, Shape)
+            constant = expression / scaleFunction * System.Math.Exp(left)
         Else
             constant = 0.0R
         End If
@@ -22,8 +22,8 @@ Partial Public Class Distribution
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function GeneralizedLogisticPDF(X As Double, Location As Double, Scale As Double, Shape As Double) As Double
         Dim right As Double, bottom As Double, constant As Double
-        right = Shape / Scale * Exp((Location - X) / Scale)
-        bottom = Pow(1 + Exp((Location - X) / Scale), Scale + 1)
+        right = Shape / Scale * System.Math.Exp((Location - X) / Scale)
+        bottom = System.Math.Pow(1 + System.Math.Exp((Location - X) / Scale), Scale + 1)
         constant = right / bottom
         GeneralizedLogisticPDF = constant
     End Function
@@ -36,70 +36,70 @@ Partial Public Class Distribution
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function GompertzPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim right As Double, left As Double, constant As Double
-        right = 1 / Scale * Exp((Location - X) / Scale)
-        left = -1 * Exp((Location - X) / Scale)
-        constant = right * Exp(left)
+        right = 1 / Scale * System.Math.Exp((Location - X) / Scale)
+        left = -1 * System.Math.Exp((Location - X) / Scale)
+        constant = right * System.Math.Exp(left)
         GompertzPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function HalfNormalPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, left_expression As Double, constant As Double
-        ' X = Location with Scale 1 gives Sqrt(2/π) ≈ 0.7979, which is twice the normal peak.
-        left_expression = 1.0R / Scale * Sqrt(2.0R / PI)
-        left = -0.5R * Pow((X - Location) / Scale, 2.0R)
-        constant = left_expression * Exp(left)
+        ' X = Location with Scale 1 gives System.Math.Sqrt(2/π) ≈ 0.7979, which is twice the normal peak.
+        left_expression = 1.0R / Scale * System.Math.Sqrt(2.0R / System.Math.PI)
+        left = -0.5R * System.Math.Pow((X - Location) / Scale, 2.0R)
+        constant = left_expression * System.Math.Exp(left)
         HalfNormalPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function HyperbolicSecantPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, z As Double, constant As Double
-        left = 1 / (Scale * PI)
+        left = 1 / (Scale * System.Math.PI)
         z = (X - Location) / Scale
         constant = left * Standard.SecH(z)
         HyperbolicSecantPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function InverseNormalPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim exp_expression As Double, expression As Double, constant As Double
-        expression = Sqrt(Scale / (2 * PI * Pow(X, 3)))
-        exp_expression = -Scale / (2 * X) * Pow((X - Location) / Location, 2)
-        constant = expression * Exp(exp_expression)
+        expression = System.Math.Sqrt(Scale / (2 * System.Math.PI * System.Math.Pow(X, 3)))
+        exp_expression = -Scale / (2 * X) * System.Math.Pow((X - Location) / Location, 2)
+        constant = expression * System.Math.Exp(exp_expression)
         InverseNormalPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function LaplacePDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, right As Double, constant As Double
         ' X = Location with Scale 2 gives 1/4 = 0.25.
         left = 1 / (2 * Scale)
-        right = -1 * (AbsNum(X - Location) / Scale)
-        constant = left * Exp(right)
+        right = -1 * (System.Math.Abs(X - Location) / Scale)
+        constant = left * System.Math.Exp(right)
         LaplacePDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function LogisticPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, right As Double, constant As Double
         left = 1 / Scale
-        right = AbsNum(X - Location) / Scale
-        constant = left * Exp(right) / Pow(1 + Exp(right), 2)
+        right = System.Math.Abs(X - Location) / Scale
+        constant = left * System.Math.Exp(right) / System.Math.Pow(1 + System.Math.Exp(right), 2)
         LogisticPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function LogNormalPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim exponent As Double, left As Double, constant As Double
-        left = 1 / (X * Scale * Sqrt(2 * PI))
-        exponent = -0.5R * Pow((Log(X) - Location) / Scale, 2.0R)
-        constant = left * Exp(exponent)
+        left = 1 / (X * Scale * System.Math.Sqrt(2 * System.Math.PI))
+        exponent = -0.5R * System.Math.Pow((System.Math.Log(X) - Location) / Scale, 2.0R)
+        constant = left * System.Math.Exp(exponent)
         LogNormalPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function NakagamiPDF(X As Double, Location As Double, Scale As Double, DegreesOfFreedom As Double) As Double
         Dim left As Double, gammaFunction As Double, exponent As Double, constant As Double
-        left = 2 * Pow(DegreesOfFreedom, DegreesOfFreedom)
-        left *= Pow((X - Location) / Scale, 2 * Scale - 1)
-        gammaFunction = Scale * GammaFunc(DegreesOfFreedom)
-        exponent = -Scale * Pow((X - Location) / Scale, 2)
-        constant = left / gammaFunction * Exp(exponent)
+        left = 2 * System.Math.Pow(DegreesOfFreedom, DegreesOfFreedom)
+        left *= System.Math.Pow((X - Location) / Scale, 2 * Scale - 1)
+        gammaFunction = Scale * SpecialFunctions.Gamma(DegreesOfFreedom)
+        exponent = -Scale * System.Math.Pow((X - Location) / Scale, 2)
+        constant = left / gammaFunction * System.Math.Exp(exponent)
         NakagamiPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function NormalPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim exp_exoression As Double, left As Double, constant As Double
-        ' Scale is the standard deviation. X = Location with Scale 1 gives 1/Sqrt(2π) ≈ 0.3989.
-        left = 1 / (Sqrt(2 * PI * Pow(Scale, 2)))
-        exp_exoression = (-1 / 2) * Pow((X - Location) / Scale, 2)
-        constant = left * Exp(exp_exoression)
+        ' Scale is the standard deviation. X = Location with Scale 1 gives 1/System.Math.Sqrt(2π) ≈ 0.3989.
+        left = 1 / (System.Math.Sqrt(2 * System.Math.PI * System.Math.Pow(Scale, 2)))
+        exp_exoression = (-1 / 2) * System.Math.Pow((X - Location) / Scale, 2)
+        constant = left * System.Math.Exp(exp_exoression)
         NormalPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function ParetoPDF(X As Double, Location As Double, Scale As Double) As Double
@@ -121,14 +121,14 @@ Partial Public Class Distribution
         Dim inRange As Boolean
         inRange = X < 170
         If inRange Then
-            numerator = Pow(Expectation, X) * Exp(-Expectation)
-            factorialValue = Factorial(X)
+            numerator = System.Math.Pow(Expectation, X) * System.Math.Exp(-Expectation)
+            factorialValue = Standard.Factorial170(X)
             fraction = numerator / factorialValue
         Else
             inRange = X < 681
             If inRange Then
-                numerator = Pow(Expectation, X) * Exp(-Expectation)
-                factorialValue = LargeFactorial(X)
+                numerator = System.Math.Pow(Expectation, X) * System.Math.Exp(-Expectation)
+                factorialValue = Standard.Factorial681(X)
                 fraction = numerator / factorialValue
             Else
                 fraction = 0
@@ -139,13 +139,13 @@ Partial Public Class Distribution
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function RayleighPDF(X As Double, Scale As Double) As Double
         ' This is Weibull with Location 0 and Shape 2, i.e. 2/Scale * (X/Scale) *
-        ' Exp(-(X/Scale)^2). X = 1 and Scale = 1 give 2*e^-1 ≈ 0.7358.
+        ' System.Math.Exp(-(X/Scale)^2). X = 1 and Scale = 1 give 2*e^-1 ≈ 0.7358.
         Return WeinbullPDF(X, 0, Scale, 2)
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function ReciprocalPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim k As Double, constant As Double
         Dim fraction As Boolean
-        k = Log(Scale / Location)
+        k = System.Math.Log(Scale / Location)
         k *= X
         ' When k is zero (Scale equals Location, or X is 0), it is replaced with Double.MinValue.
         ' That avoids a division by zero and yields a tiny negative value instead of infinity.
@@ -169,21 +169,21 @@ Partial Public Class Distribution
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function SemicircularPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, z As Double, constant As Double
-        z = 1 - (Pow((X - Location) / Scale, 2))
-        left = 2 / (Scale * PI)
-        constant = left * Sqrt(z)
+        z = 1 - (System.Math.Pow((X - Location) / Scale, 2))
+        left = 2 / (Scale * System.Math.PI)
+        constant = left * System.Math.Sqrt(z)
         SemicircularPDF = constant
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function StudentTPDF(X As Double, Location As Double, Scale As Double, DegreesOfFreedom As Integer) As Double
         Dim left As Double, right As Double, top As Double, constant As Double
 
         ' The "/" operator divides as floating point, so an odd DegreesOfFreedom gives a
-        ' half-integer argument. For example, 4 degrees gives GammaFunc(2.5) and 3 degrees gives
-        ' GammaFunc(2.0).
-        top = GammaFunc((DegreesOfFreedom + 1) / 2)
-        right = Scale * Sqrt(PI * DegreesOfFreedom)
-        right *= GammaFunc(DegreesOfFreedom / 2)
-        left = Pow((X - Location) / Scale, 2) / DegreesOfFreedom
+        ' half-integer argument. For example, 4 degrees gives SpecialFunctions.Gamma(2.5) and 3 degrees gives
+        ' SpecialFunctions.Gamma(2.0).
+        top = SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2)
+        right = Scale * System.Math.Sqrt(System.Math.PI * DegreesOfFreedom)
+        right *= SpecialFunctions.Gamma(DegreesOfFreedom / 2)
+        left = System.Math.Pow((X - Location) / Scale, 2) / DegreesOfFreedom
         left = 1 + left
         left = System.Math.Pow(left, -1 * (DegreesOfFreedom + 1) / 2)
 
@@ -210,31 +210,31 @@ Partial Public Class Distribution
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function WeinbullPDF(X As Double, Location As Double, Scale As Double, Shape As Double) As Double
         Dim right As Double, left As Double, constant As Double
 
-        right = Shape / Scale * Pow((X - Location) / Scale, Shape - 1)
-        left = -Pow((X - Location) / Scale, Shape)
+        right = Shape / Scale * System.Math.Pow((X - Location) / Scale, Shape - 1)
+        left = -System.Math.Pow((X - Location) / Scale, Shape)
 
-        constant = right * Exp(left)
+        constant = right * System.Math.Exp(left)
         WeinbullPDF = constant
     End Function
 #End Region
 
 #Region "Cumulative Distribution Function"
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function BernoulliCDF(X As Integer, NumberOfTrials As Integer) As Double
-        Dim constant As Double = Binomial(X, NumberOfTrials) - Binomial(0L, NumberOfTrials)
+        Dim constant As Double = SpecialFunctions.Binomial(X, NumberOfTrials) - SpecialFunctions.Binomial(0L, NumberOfTrials)
         BernoulliCDF = constant
     End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function BetaCDF(X As Double, Location As Double, Scale As Double, Shape1 As Double, Shape2 As Double) As Double
         ' X is mapped onto the unit interval using Scale as the upper bound. Location 2, Scale 6
         ' and X 3 give 0.25 before the Beta call.
-        Return BetaInverseIRB((X - Location) / (Scale - Location), Shape1, Shape2)
+        Return SpecialFunctions.BetaIncomplete((X - Location) / (Scale - Location), Shape1, Shape2)
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function BradfordCDF(X As Double, Location As Double, Scale As Double, Shape As Double) As Double
         Dim fraction As Double, logShape As Double, log_expression As Double, constant As Double
-        ' X = Location gives Log(1)/Log(Shape+1) = 0, and X = Scale gives
-        ' Log(1+Shape)/Log(Shape+1) = 1. A Shape of 0 makes both logs zero, which gives 0/0.
-        log_expression = Log(1 + Shape * (X - Location) / (Scale - Location))
-        logShape = Log(Shape + 1)
+        ' X = Location gives System.Math.Log(1)/System.Math.Log(Shape+1) = 0, and X = Scale gives
+        ' System.Math.Log(1+Shape)/System.Math.Log(Shape+1) = 1. A Shape of 0 makes both logs zero, which gives 0/0.
+        log_expression = System.Math.Log(1 + Shape * (X - Location) / (Scale - Location))
+        logShape = System.Math.Log(Shape + 1)
         fraction = log_expression / logShape
         constant = fraction
         BradfordCDF = constant

@@ -13,7 +13,7 @@ Partial Public Class Distribution
         'Cumullative Distribution Function
         'Scale>0, Shape1>0, Shape2>0
 
-        Return NError.Pow(1 + NError.Pow(((X - Location) / Scale), -Shape1), -Shape2 - 1) 'outputs CDF
+        Return System.Math.Pow(1 + System.Math.Pow(((X - Location) / Scale), -Shape1), -Shape2 - 1) 'outputs CDF
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function BinomialCDF(ByVal X As Long, ByVal NumberOfTrials As Double, ByVal TargetSuccesses As Integer) As Double
         'Cumullative Distribution Function
@@ -38,7 +38,7 @@ Partial Public Class Distribution
         'Scale>0
         'DegreesOfFreedom >0
 
-        Return Gamma(0.5 * System.Math.Pow((X - Location) / Scale, 2), DegreesOfFreedom / 2) 'outputs CDF
+        Return SpecialFunctions.GammaIncomplete(DegreesOfFreedom / 2, 0.5 * System.Math.Pow((X - Location) / Scale, 2)) 'outputs CDF
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function CosineCDF(ByVal X As Double, ByVal Location As Double, ByVal Scale As Double) As Double
         'Cumullative Distribution Function
@@ -54,7 +54,7 @@ Partial Public Class Distribution
         'Scale>0
         'Shape>0
 
-        Return DoubleWeibullPDF(X, Location, Scale, Shape) - DoubleWeibullPDF(0, Location, Scale, Shape)
+        Return DoubleWeinbullPDF(X, Location, Scale, Shape) - DoubleWeinbullPDF(0, Location, Scale, Shape)
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function ExtremeLBCDF(ByVal X As Double, ByVal Location As Double, ByVal Scale As Double, ByVal Shape As Double) As Double
         'Cumullative Distribution Function
@@ -110,7 +110,7 @@ Partial Public Class Distribution
         'Scale>0
         'Shape>0
 
-        Return Gamma((X - Location) / Scale, Shape)
+        Return SpecialFunctions.GammaIncomplete(Shape, (X - Location) / Scale)
         'Gamma function is written in Special Functions Regions, Statistical functions
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function GeneralizedGammaCDF(ByVal X As Double, ByVal Location As Double, ByVal Scale As Double, ByVal Shape As Double) As Double
@@ -130,13 +130,13 @@ Partial Public Class Distribution
             ' If Location*X is negative and Shape is not a whole number, ^ yields NaN, and that
             ' NaN is returned as is. Scale goes in as the second Gamma argument, the slot GammaCDF
             ' fills with Shape.
-            I = Gamma((Location * X) ^ Shape, Scale)
+            I = SpecialFunctions.GammaIncomplete(Scale, (Location * X) ^ Shape)
         Else
             Position = Shape < 0
             If Position Then
                 ' With a negative Shape, a zero Location*X is raised to a negative power, which
                 ' makes the Gamma argument Infinity.
-                I = 1 - Gamma((Location * X) ^ Shape, Scale)
+                I = 1 - SpecialFunctions.GammaIncomplete(Scale, (Location * X) ^ Shape)
             Else
                 I = 0
             End If
@@ -220,7 +220,7 @@ Partial Public Class Distribution
         ' Location. Example: X 12, Location 10, Scale 2 gives Z = 1, and the standard normal CDF
         ' of 1 is about 0.8413.
         Z = (X - Location) / Scale
-        N = StandardNormalCDF(Z)
+        N = NormalCDF(Z, 0, 1)
 
         Return N
     End Function
@@ -250,7 +250,7 @@ Partial Public Class Distribution
         'X: from 0 to +infinity
         'Scale>0
 
-        Return RayleighPDF(X, 0, Scale, 2) - RayleighPDF(0, 0, Scale, 2)
+        Return RayleighPDF(X, Scale) - RayleighPDF(0, Scale)
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function ReciprocalCDF(ByVal X As Double, ByVal Location As Double, ByVal Scale As Double) As Double
         'Cumullative Distribution Function
@@ -293,7 +293,7 @@ Partial Public Class Distribution
         'Scale>0
         'Shape>0
 
-        Return WeibullPDF(X, Location, Scale, Shape) - WeibullPDF(0, Location, Scale, Shape)
+        Return WeinbullPDF(X, Location, Scale, Shape) - WeinbullPDF(0, Location, Scale, Shape)
     End Function
 
 #End Region
@@ -366,7 +366,7 @@ Partial Public Class Distribution
             .Kurtosis = 3.0 * (Aaaa / BaFH1 - 1.0)
 
             'Skew
-            Aaaa = NError.Pow((Shape1 * Shape2) / ((Shape1 + Shape2 + 1.0) * (Shape1 + Shape2) ^ 2), 1.5)
+            Aaaa = System.Math.Pow((Shape1 * Shape2) / ((Shape1 + Shape2 + 1.0) * (Shape1 + Shape2) ^ 2), 1.5)
             ' Equal shapes make (Shape2 - Shape1) zero, so Skew is exactly 0 for symmetric inputs.
             .Skew = ((2 * Shape1 * Shape2) * (Shape2 - Shape1)) / ((Shape1 + Shape2) ^ 3.0 * (Shape1 + Shape2 + 1.0) * (Shape1 + Shape2 + 2.0) * Aaaa)
 
@@ -457,12 +457,12 @@ Partial Public Class Distribution
             .Skew = Num / Den
 
             'Quartiles
-            Num = Location * (Shape + 1) - Scale + (Scale - Location) * NError.Pow(Shape + 1, 0.25)
+            Num = Location * (Shape + 1) - Scale + (Scale - Location) * System.Math.Pow(Shape + 1, 0.25)
             ' This is the same inverse CDF at p = 0.25. Location 0, Scale 1, Shape 3 gives (4^0.25
             ' - 1)/3, about 0.138.
             .Quartile1 = Num / Shape
 
-            Num = Location * (Shape + 1) - Scale + (Scale - Location) * NError.Pow(Shape + 1, 0.75)
+            Num = Location * (Shape + 1) - Scale + (Scale - Location) * System.Math.Pow(Shape + 1, 0.75)
             ' This is the inverse CDF at p = 0.75. The same inputs give (4^0.75 - 1)/3, about
             ' 0.609.
             .Quartile3 = Num / Shape

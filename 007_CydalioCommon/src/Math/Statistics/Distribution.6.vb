@@ -23,10 +23,10 @@ Namespace Math.Statistics
             ' MeanTerms and VarianceTerms are scratch numerator and denominator. Their names do
             ' not match their contents after the mean, and each later block overwrites both.
             With Characteristic
-                ' Example with DegreesOfFreedom 2 and Scale 1, where Gamma(1.5) ≈ 0.8862 and
-                ' Gamma(1) = 1: mean = Location + 1.4142 * 0.8862 ≈ Location + 1.2533.
-                MeanTerms = Sqrt(2) * Scale * Gamma((DegreesOfFreedom + 1) / 2)
-                VarianceTerms = Gamma(DegreesOfFreedom / 2)
+                ' Example with DegreesOfFreedom 2 and Scale 1, where SpecialFunctions.Gamma(1.5) ≈ 0.8862 and
+                ' SpecialFunctions.Gamma(1) = 1: mean = Location + 1.4142 * 0.8862 ≈ Location + 1.2533.
+                MeanTerms = Sqrt(2) * Scale * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2)
+                VarianceTerms = SpecialFunctions.Gamma(DegreesOfFreedom / 2)
                 .Mean = Location + MeanTerms / VarianceTerms
                 ' NaN marks a figure with no formula here. Zero is used for this in the stub
                 ' functions below.
@@ -34,28 +34,28 @@ Namespace Math.Statistics
                 ' Math.Sqrt returns NaN for DegreesOfFreedom below 1, so the mode is NaN there
                 ' instead of raising an error. With DegreesOfFreedom 2 it is Location + Scale.
                 .Mod = Location + Scale * Sqrt(DegreesOfFreedom - 1)
-                MeanTerms = 2 * (Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
-                VarianceTerms = (Gamma(DegreesOfFreedom / 2)) ^ 2
+                MeanTerms = 2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
+                VarianceTerms = (SpecialFunctions.Gamma(DegreesOfFreedom / 2)) ^ 2
                 ' Same example, DegreesOfFreedom 2 and Scale 1: variance = 2 - 2 * 0.7854 / 1 ≈
                 ' 0.4292.
                 .Variance = Scale ^ 2 * (DegreesOfFreedom - MeanTerms / VarianceTerms)
                 ' This kurtosis block starts by assigning MeanTerms afresh, so it reads nothing
                 ' left by the variance block. Keep that first assignment first if the blocks are
                 ' moved.
-                MeanTerms = 2 * DegreesOfFreedom * (1 - DegreesOfFreedom) * (Gamma(DegreesOfFreedom / 2) ^ 4)
-                MeanTerms = MeanTerms + (24 * (Gamma((DegreesOfFreedom + 1) / 2) ^ 4))
-                MeanTerms = MeanTerms + (8 * (2 * DegreesOfFreedom - 1) * (Gamma(DegreesOfFreedom / 2) ^ 2) * (Gamma((DegreesOfFreedom + 1) / 2) ^ 2))
-                VarianceTerms = DegreesOfFreedom * Gamma(DegreesOfFreedom / 2) - 2 * (Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
+                MeanTerms = 2 * DegreesOfFreedom * (1 - DegreesOfFreedom) * (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 4)
+                MeanTerms = MeanTerms + (24 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 4))
+                MeanTerms = MeanTerms + (8 * (2 * DegreesOfFreedom - 1) * (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2))
+                VarianceTerms = DegreesOfFreedom * SpecialFunctions.Gamma(DegreesOfFreedom / 2) - 2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
                 VarianceTerms = (VarianceTerms ^ 2)
                 .Kurtosis = MeanTerms / VarianceTerms
                 ' The skewness block also restarts both scratch variables, so the kurtosis value
                 ' above does not feed into it.
-                MeanTerms = 4 * (Gamma((DegreesOfFreedom + 1) / 2) ^ 3)
-                MeanTerms = MeanTerms + ((Gamma(DegreesOfFreedom / 2) ^ 2) * (2 * Gamma((DegreesOfFreedom + 1) / 2) - 3 * DegreesOfFreedom * Gamma((DegreesOfFreedom + 1) / 2)))
+                MeanTerms = 4 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 3)
+                MeanTerms = MeanTerms + ((SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) * (2 * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) - 3 * DegreesOfFreedom * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2)))
                 MeanTerms = Sqrt(2) * MeanTerms
-                VarianceTerms = (2 * (Gamma((DegreesOfFreedom + 1) / 2) ^ 2)) / (Gamma(DegreesOfFreedom / 2) ^ 2)
+                VarianceTerms = (2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)) / (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2)
                 VarianceTerms = DegreesOfFreedom - VarianceTerms
-                VarianceTerms = (Gamma(DegreesOfFreedom / 2) ^ 3) * (VarianceTerms ^ 1.5)
+                VarianceTerms = (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 3) * (VarianceTerms ^ 1.5)
                 .Skew = MeanTerms / VarianceTerms
                 .Quartile1 = Double.NaN
                 .Quartile3 = Double.NaN
@@ -140,9 +140,9 @@ Namespace Math.Statistics
                 .Mean = Location
                 .Median = Location
                 .Mod = Double.NaN
-                ' Example with Shape 1: Gamma(3) = 2, so variance = 2 * Scale^2. With Shape 2,
-                ' Gamma(2) = 1 and variance = Scale^2.
-                .Variance = Gamma((Shape + 2) / Shape) * Scale ^ 2
+                ' Example with Shape 1: SpecialFunctions.Gamma(3) = 2, so variance = 2 * Scale^2. With Shape 2,
+                ' SpecialFunctions.Gamma(2) = 1 and variance = Scale^2.
+                .Variance = SpecialFunctions.Gamma((Shape + 2) / Shape) * Scale ^ 2
                 .Skew = 0
                 .Kurtosis = Double.NaN
                 .Quartile1 = Double.NaN
@@ -214,17 +214,17 @@ Namespace Math.Statistics
                 .Mean = Location + Scale
                 ' The median sits below the mean (Location + Scale) because the distribution is
                 ' right-skewed.
-                .Median = Location + Scale * Ln(2)
+                .Median = Location + Scale * System.Math.Log(2)
                 .Mod = Location
                 .Variance = Scale ^ 2
                 .Skew = 2
                 ' This is excess kurtosis: 6 for every Scale. The skewness above is 2 for every
                 ' Scale.
                 .Kurtosis = 6
-                ' Ln(1 / (1 - p)) gives the p quantile above Location. For p = 0.25 this is Scale
-                ' * Ln(4/3), and for p = 0.75 it is Scale * Ln(4).
-                .Quartile1 = Location + Scale * Ln(1 / (1 - 0.25))
-                .Quartile3 = Location + Scale * Ln(1 / (1 - 0.75))
+                ' System.Math.Log(1 / (1 - p)) gives the p quantile above Location. For p = 0.25 this is Scale
+                ' * System.Math.Log(4/3), and for p = 0.75 it is Scale * System.Math.Log(4).
+                .Quartile1 = Location + Scale * System.Math.Log(1 / (1 - 0.25))
+                .Quartile3 = Location + Scale * System.Math.Log(1 / (1 - 0.75))
             End With
             Return Characteristic
         End Function

@@ -349,7 +349,7 @@ Namespace Math.Statistics
                 ' truncation, and DegreesOfFreedom = 2 yields positive infinity rather than an
                 ' exception. Example: Nu = 4 and Lambda = 1 give variance 2.
                 .Variance = (DegreesOfFreedom / (DegreesOfFreedom - 2)) * Scale ^ 2
-                .Kurtosis = 3 * ((DegreesOfFreedom - 2) ^ 2 * GammFunc(DegreesOfFreedom / 2 - 2) / 4 * GammFunc(DegreesOfFreedom / 2) - 1)
+                .Kurtosis = 3 * ((DegreesOfFreedom - 2) ^ 2 * SpecialFunctions.Gamma(DegreesOfFreedom / 2 - 2) / 4 * SpecialFunctions.Gamma(DegreesOfFreedom / 2) - 1)
                 .Skew = 0
                 .Mod = Location
                 .Median = Location
