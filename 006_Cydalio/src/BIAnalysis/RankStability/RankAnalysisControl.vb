@@ -15,7 +15,7 @@ Namespace BIAnalysis.RankStability
 ''' </summary>
 Public Class RankAnalysisControl
     Inherits RankAnalysisScrollableControl
-    Implements IColorSchema, ISuperToolTip
+    Implements IColorSchema, ISuperToolTip, ILicense
 
     ''' <summary>
     ''' Delegates to the hosting form. Returns Nothing when the control is not on a form
@@ -58,15 +58,15 @@ Public Class RankAnalysisControl
     ''' <summary>
     ''' Uses the same lookup. Returns None when no hosting form supplies a license.
     ''' </summary>
-    Public ReadOnly Property License() As Constants.LicenseEnum Implements ISuperToolTip.License
+    Public ReadOnly Property License() As Constants.LicenseEnum Implements ILicense.License
         Get
             Dim FrmParent As Form
             Dim SuperToolTipInterface As Type
             FrmParent = CType(Me.FindForm, Form)
             If FrmParent IsNot Nothing Then
-                SuperToolTipInterface = FrmParent.GetType.GetInterface(GetType(ISuperToolTip).Name)
+                SuperToolTipInterface = FrmParent.GetType.GetInterface(GetType(ILicense).Name)
                 If SuperToolTipInterface IsNot Nothing AndAlso SuperToolTipInterface.IsInterface Then
-                    Return CType(FrmParent, ISuperToolTip).License
+                    Return CType(FrmParent, ILicense).License
                 End If
             End If
             Return Constants.LicenseEnum.None 'Default is none

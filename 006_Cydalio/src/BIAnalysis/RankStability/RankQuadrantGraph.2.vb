@@ -107,7 +107,7 @@ Namespace BIAnalysis.RankStability
         ''' An unchanged value is ignored so no rebuild happens. A changed value is stored, the
         ''' icons are rebuilt, then bBypassRebuildChart is set.
         ''' </summary>
-        Public Property LowHighColor() As Color Implements Cydalio.Common.IColorSchema.LowHighColor
+        Public Property LowHighColor() As Color
             Get
                 Return Me.mvarLowHighColor
             End Get
@@ -127,7 +127,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property LowHighColor2() As Color Implements Cydalio.Common.IColorSchema.LowHighColor2
+        Public Property LowHighColor2() As Color
             Get
                 Return Me.mvarLowHighColor2
             End Get
@@ -141,7 +141,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property HighHighColor() As Color Implements Cydalio.Common.IColorSchema.HighHighColor
+        Public Property HighHighColor() As Color
             Get
                 Return Me.mvarHighHighColor
             End Get
@@ -155,7 +155,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property HighHighColor2() As Color Implements Cydalio.Common.IColorSchema.HighHighColor2
+        Public Property HighHighColor2() As Color
             Get
                 Return Me.mvarHighHighColor2
             End Get
@@ -169,7 +169,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property LowLowColor() As Color Implements Cydalio.Common.IColorSchema.LowLowColor
+        Public Property LowLowColor() As Color
             Get
                 Return Me.mvarLowLowColor
             End Get
@@ -183,7 +183,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property LowLowColor2() As Color Implements Cydalio.Common.IColorSchema.LowLowColor2
+        Public Property LowLowColor2() As Color
             Get
                 Return Me.mvarLowLowColor2
             End Get
@@ -197,7 +197,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property HighLowColor() As Color Implements Cydalio.Common.IColorSchema.HighLowColor
+        Public Property HighLowColor() As Color
             Get
                 Return Me.mvarHighLowColor
             End Get
@@ -211,7 +211,7 @@ Namespace BIAnalysis.RankStability
                 Me.bBypassRebuildChart = True
             End Set
         End Property
-        Public Property HighLowColor2() As Color Implements Cydalio.Common.IColorSchema.HighLowColor2
+        Public Property HighLowColor2() As Color
             Get
                 Return Me.mvarHighLowColor2
             End Get

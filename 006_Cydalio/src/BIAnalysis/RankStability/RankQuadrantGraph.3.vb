@@ -149,7 +149,7 @@ Partial Public Class RankQuadrantGraph
     ' Property : HeaderColor1
     ' Date     : 11/26/2007
     '----------------------------------------------------------------------------------------
-    Public ReadOnly Property HeaderColor1() As System.Drawing.Color Implements Cydalio.Common.IColorSchema.HeaderColor1
+    Public ReadOnly Property HeaderColor1() As System.Drawing.Color
         Get
             ' The scheme is read from ConfigSettings on every access and never cached, so a change
             ' there shows at the next paint. Schemes not listed fall back to Green.
@@ -187,7 +187,7 @@ Partial Public Class RankQuadrantGraph
     ' Property : HeaderColor2
     ' Date     : 11/26/2007
     '----------------------------------------------------------------------------------------
-    Public ReadOnly Property HeaderColor2() As System.Drawing.Color Implements Cydalio.Common.IColorSchema.HeaderColor2
+    Public ReadOnly Property HeaderColor2() As System.Drawing.Color
         Get
             ' Read from ConfigSettings on every access. Schemes not listed fall back to Green.
             Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = ConfigSettings.HeaderColorSchema
@@ -223,7 +223,7 @@ Partial Public Class RankQuadrantGraph
     ' Property : HeaderBorderColor
     ' Date     : 11/26/2007
     '----------------------------------------------------------------------------------------
-    Public ReadOnly Property HeaderBorderColor() As System.Drawing.Color Implements Cydalio.Common.IColorSchema.HeaderBorderColor
+    Public ReadOnly Property HeaderBorderColor() As System.Drawing.Color
         Get
             ' Read from ConfigSettings on every access. Schemes not listed fall back to Black.
             Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = ConfigSettings.HeaderColorSchema
@@ -254,7 +254,7 @@ Partial Public Class RankQuadrantGraph
         End Get
     End Property
 
-    Public ReadOnly Property PanelID() As String Implements Cydalio.Common.IImageList.PanelID
+    Public ReadOnly Property PanelID() As String
         Get
             Dim flag As Boolean
             ' Matches SmartPanel only by exact type, so a subclass of SmartPanel is not matched.
@@ -271,7 +271,7 @@ Partial Public Class RankQuadrantGraph
         End Get
     End Property
 
-    Public ReadOnly Property SourcePanelID() As String Implements Cydalio.Common.IImageList.SourcePanelID
+    Public ReadOnly Property SourcePanelID() As String
         Get
             ' With no table attached, callers get an empty string rather than Nothing.
             If mvarRankTrendTable Is Nothing Then

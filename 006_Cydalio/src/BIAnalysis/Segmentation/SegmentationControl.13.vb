@@ -10,7 +10,7 @@ Namespace BIAnalysis.Segmentation
 
 #Region " IColorSchema implementation "
 
-        Public Function ParseString(ByVal MyString As String) As String Implements IColorSchema.ParseString
+        Public Function ParseString(ByVal MyString As String) As String
 
             ' The parsed values go into locals first. The fields are written only after the whole
             ' loop succeeds, so a bad entry leaves the current scheme untouched.

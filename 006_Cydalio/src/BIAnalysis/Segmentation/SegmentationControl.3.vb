@@ -22,8 +22,7 @@ Namespace BIAnalysis.Segmentation
         ''' fall into Case Else here, which also catches any value outside the six. So an unlisted
         ''' value still gets the blue colour instead of the default Color.
         ''' </summary>
-        Public Property BackColor1 As Drawing.Color _
-                Implements IColorSchema.BackColor1
+        Public Property BackColor1 As Drawing.Color
             Get
                 ' Office2007Black and Office2010Black take separate branches here. The Root, Data
                 ' and Parent properties send both of them through one branch.
@@ -47,8 +46,7 @@ Namespace BIAnalysis.Segmentation
         ''' This Select has no Case Else. A value outside the six listed styles ends the getter
         ''' without a Return and yields the default Color.
         ''' </summary>
-        Public Property BackColor2 As Drawing.Color _
-                Implements IColorSchema.BackColor2
+        Public Property BackColor2 As Drawing.Color
             Get
                 Select Case mvarColorSchema
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -71,8 +69,7 @@ Namespace BIAnalysis.Segmentation
         ''' this control, not mvarColorSchema. They can therefore differ from BackColor1 and
         ''' BackColor2 on the same control.
         ''' </summary>
-        Public ReadOnly Property RootBackColor1 As Drawing.Color _
-                Implements IColorSchema.RootBackColor1
+        Public ReadOnly Property RootBackColor1 As Drawing.Color
             Get
                 ' Each style pair (2007 and 2010) returns one shared colour. A value outside the
                 ' six styles matches no Case and returns the default Color. The same holds for
@@ -88,8 +85,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property RootBackColor2 As Drawing.Color _
-                Implements IColorSchema.RootBackColor2
+        Public ReadOnly Property RootBackColor2 As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -102,8 +98,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property RootBorderColor As Drawing.Color _
-                Implements IColorSchema.RootBorderColor
+        Public ReadOnly Property RootBorderColor As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -121,8 +116,7 @@ Namespace BIAnalysis.Segmentation
         ''' the default Color, and any unlisted value gets the blue colour. The back and border
         ''' colours behave differently.
         ''' </summary>
-        Public ReadOnly Property RootForeColor As Drawing.Color _
-                Implements IColorSchema.RootForeColor
+        Public ReadOnly Property RootForeColor As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Silver, ColorSchemaEnum.Office2010Silver
@@ -135,8 +129,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property DataBackColor1 As Drawing.Color _
-                Implements IColorSchema.DataBackColor1
+        Public ReadOnly Property DataBackColor1 As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -149,8 +142,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property DataBackColor2 As Drawing.Color _
-                Implements IColorSchema.DataBackColor2
+        Public ReadOnly Property DataBackColor2 As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -163,8 +155,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property DataBorderColor As Drawing.Color _
-                Implements IColorSchema.DataBorderColor
+        Public ReadOnly Property DataBorderColor As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -181,8 +172,7 @@ Namespace BIAnalysis.Segmentation
         ''' This mirrors RootForeColor: the blue styles sit under Case Else. An unlisted style
         ''' therefore gets the blue text colour, not the default Color.
         ''' </summary>
-        Public ReadOnly Property DataForeColor As Drawing.Color _
-                Implements IColorSchema.DataForeColor
+        Public ReadOnly Property DataForeColor As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Silver, ColorSchemaEnum.Office2010Silver
@@ -199,8 +189,7 @@ Namespace BIAnalysis.Segmentation
         ''' Parent has no fore colour among these members. Its text presumably takes one of the fore
         ''' colours above, but nothing in this file binds that.
         ''' </summary>
-        Public ReadOnly Property ParentBackColor1 As Drawing.Color _
-                Implements IColorSchema.ParentBackColor1
+        Public ReadOnly Property ParentBackColor1 As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -213,8 +202,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property ParentBackColor2 As Drawing.Color _
-                Implements IColorSchema.ParentBackColor2
+        Public ReadOnly Property ParentBackColor2 As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
@@ -227,8 +215,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property ParentBorderColor As Drawing.Color _
-                Implements IColorSchema.ParentBorderColor
+        Public ReadOnly Property ParentBorderColor As Drawing.Color
             Get
                 Select Case SARoYOv7B6o4YlkZv6d(Me)
                     Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue

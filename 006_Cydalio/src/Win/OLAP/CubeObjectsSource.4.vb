@@ -134,7 +134,7 @@ Partial Public Class CubeObjectsSource
     ''' A scheme with no case leaves the current colours unchanged. Custom gets the same colours as
     ''' Gray.
     ''' </summary>
-    Public Sub AdjustColorSchema() Implements Common.IColorSchema.AdjustColorSchema
+    Public Sub AdjustColorSchema()
         Dim ColorSchema As Integer
 
         ColorSchema = CType(Me.ColorSchema, Integer)
@@ -166,7 +166,7 @@ Partial Public Class CubeObjectsSource
     ''' Applies the same mapping to the given scheme. This method does not store the scheme; it only
     ''' sets the colours.
     ''' </summary>
-    Public Sub AdjustColorSchema(ByVal MyColorSchemaEnum As Common.Constants.ColorSchemaEnum) Implements Common.IColorSchema.AdjustColorSchema
+    Public Sub AdjustColorSchema(ByVal MyColorSchemaEnum As Common.Constants.ColorSchemaEnum)
         Dim ColorSchema As Integer
 
         ColorSchema = CType(MyColorSchemaEnum, Integer)

@@ -175,7 +175,7 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        Public Sub AdjustColorSchema(ByVal MyColorSchema As ColorSchemaEnum) Implements IColorSchema.AdjustColorSchema
+        Public Sub AdjustColorSchema(ByVal MyColorSchema As ColorSchemaEnum)
             mvarColorSchema = MyColorSchema
             ' Values not listed here leave the current colours unchanged. Default and Classic
             ' produce the same grey background.

@@ -387,7 +387,7 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        Public ReadOnly Property Owner() As Object Implements Cydalio.Common.IColorSchema.Owner
+        Public ReadOnly Property Owner() As Object
             Get
                 Return mvarOwner
             End Get

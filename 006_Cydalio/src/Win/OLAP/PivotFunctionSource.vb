@@ -133,7 +133,7 @@ Public Class PivotFunctionSource
 #End Region
 
 #Region "Color Schema"
-    Public Sub AdjustColorSchema(ByVal MyColorSchema As ColorSchemaEnum) Implements IColorSchema.AdjustColorSchema
+    Public Sub AdjustColorSchema(ByVal MyColorSchema As ColorSchemaEnum)
         mvarColorSchema = MyColorSchema
         ' Cases go by the enum's numeric value; a value outside 0 to 5 is stored but leaves the
         ' current colours unchanged.

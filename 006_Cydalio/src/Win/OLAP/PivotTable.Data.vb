@@ -61,7 +61,7 @@ Namespace Win.OLAP
 
 #Region "Power Panels"
 
-        Public ReadOnly Property PanelID() As String Implements Cydalio.Common.IImageList.PanelID
+        Public ReadOnly Property PanelID() As String
             Get
                 If Me.GetType Is GetType(SmartPanel) OrElse me.Parent Is Nothing Then
                     Return Me.TopLevelControl.Name
@@ -74,7 +74,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public ReadOnly Property PanelName() As String Implements Cydalio.Common.IImageList.PanelName
+        Public ReadOnly Property PanelName() As String
             Get
                 If Me.GetType Is GetType(SmartPanel) OrElse me.Parent Is Nothing Then
                     Return "PowerPanels"
@@ -84,7 +84,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property PanelCaption() As String Implements Cydalio.Common.IImageList.PanelCaption
+        Public ReadOnly Property PanelCaption() As String
             Get
                 Dim MySmartPanel As SmartPanel
                 Dim HasGroup As Boolean

@@ -65,7 +65,7 @@ Partial Public MustInherit Class RankTrendTable
         End Set
     End Property
 
-    Public ReadOnly Property PanelID() As String Implements ILocalization.PanelID
+    Public ReadOnly Property PanelID() As String
         Get
             If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
                 Return CType(Me.Parent, SmartPanel).PanelID
@@ -76,7 +76,7 @@ Partial Public MustInherit Class RankTrendTable
             End If
         End Get
     End Property
-    Public ReadOnly Property PanelName As String Implements ILocalization.PanelName
+    Public ReadOnly Property PanelName As String
         Get
             If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
                 Return CType(Me.Parent, SmartPanel).PanelName
@@ -85,7 +85,7 @@ Partial Public MustInherit Class RankTrendTable
             End If
         End Get
     End Property
-    Public ReadOnly Property PanelCaption As String Implements ILocalization.PanelCaption
+    Public ReadOnly Property PanelCaption As String
         Get
             If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
                 Dim sp As SmartPanel = DirectCast(Me.Parent, SmartPanel)

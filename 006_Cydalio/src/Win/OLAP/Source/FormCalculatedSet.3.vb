@@ -176,7 +176,7 @@ Partial Public Class FormCalculatedSet
         End Get
     End Property
 
-    ReadOnly Property ISuperToolTip As ISuperToolTip Implements ISuperToolTip.SuperToolTip
+    ReadOnly Property ISuperToolTip As ISuperToolTip
         Get
             Return mvarISuperToolTip
         End Get

@@ -123,7 +123,7 @@ Partial Public Class FormNamedSet
     ''' <value>A <see cref="ISuperToolTip" /> of this control
     ''' </value>
     ''' <returns>A <see cref="ISuperToolTip" /></returns>
-    Public ReadOnly Property ISuperToolTip() As ISuperToolTip Implements ISuperToolTip.ISuperToolTip
+    Public ReadOnly Property ISuperToolTip() As ISuperToolTip
         Get
             Return mvarISuperToolTip
         End Get
