@@ -709,6 +709,60 @@ Partial Public Class CPHeader
     End Function
 
     '''<summary>
+    ''' Splits the draw bounds into the header's parts: after the indent the image (at the right
+    ''' end when ImagePositionLeft is off), the text in the rest, and at the right end the busy and
+    ''' error markers, each a square as high as the header, taken from the text only when shown.
+    '''</summary>
+    Protected Overridable Sub CalculateHeaderBounds()
+        Dim MyBounds As Rectangle = mvarDrawBounds
+        Dim MyMarker As Integer = MyBounds.Height
+        Dim MyImageWidth As Integer = 0
+        Dim MyRight As Integer = MyBounds.Right
+
+        If Me.HasImage() Then MyImageWidth = mvarImageGapLeftExtra + mvarImageWidth + mvarImageGapRightExtra + 4
+
+        mvarErrorBounds = If(Me.ShowError, New Rectangle(MyRight - MyMarker, MyBounds.Y, MyMarker, MyMarker), Rectangle.Empty)
+        If Me.ShowError Then MyRight -= MyMarker
+        mvarBusyBounds = If(Me.ShowBusy, New Rectangle(MyRight - MyMarker, MyBounds.Y, MyMarker, MyMarker), Rectangle.Empty)
+        If Me.ShowBusy Then MyRight -= MyMarker
+
+        If mvarImagePositionLeft Then
+            mvarImageBounds = New Rectangle(MyBounds.X + mvarIndent + 2 + mvarImageGapLeftExtra, MyBounds.Y, If(MyImageWidth > 0, mvarImageWidth, 0), MyBounds.Height)
+            mvarTextBounds = New Rectangle(MyBounds.X + mvarIndent + MyImageWidth + 2, MyBounds.Y, System.Math.Max(0, MyRight - MyBounds.X - mvarIndent - MyImageWidth - 2), MyBounds.Height)
+        Else
+            mvarImageBounds = New Rectangle(MyRight - MyImageWidth + mvarImageGapLeftExtra, MyBounds.Y, If(MyImageWidth > 0, mvarImageWidth, 0), MyBounds.Height)
+            mvarTextBounds = New Rectangle(MyBounds.X + mvarIndent + 2, MyBounds.Y, System.Math.Max(0, MyRight - MyImageWidth - MyBounds.X - mvarIndent - 2), MyBounds.Height)
+        End If
+    End Sub
+
+    '''<summary>
+    ''' The busy marker: an hourglass-like pair of triangles in the busy bounds.
+    '''</summary>
+    Protected Overridable Sub DrawBusy(ByVal g As Graphics)
+        Dim MyRectangle As Rectangle = Rectangle.Inflate(mvarBusyBounds, -4, -4)
+        If MyRectangle.Width <= 0 OrElse MyRectangle.Height <= 0 Then Exit Sub
+        Dim MyCentre As New Point(MyRectangle.X + MyRectangle.Width \ 2, MyRectangle.Y + MyRectangle.Height \ 2)
+        Using MyBrush As New SolidBrush(Me.mvarForeColor)
+            g.FillPolygon(MyBrush, New Point() {New Point(MyRectangle.Left, MyRectangle.Top), New Point(MyRectangle.Right, MyRectangle.Top), MyCentre})
+            g.FillPolygon(MyBrush, New Point() {New Point(MyRectangle.Left, MyRectangle.Bottom), New Point(MyRectangle.Right, MyRectangle.Bottom), MyCentre})
+        End Using
+    End Sub
+
+    '''<summary>
+    ''' The error marker: a red disc with a white cross in the error bounds.
+    '''</summary>
+    Protected Overridable Sub DrawError(ByVal g As Graphics)
+        Dim MyRectangle As Rectangle = Rectangle.Inflate(mvarErrorBounds, -3, -3)
+        If MyRectangle.Width <= 0 OrElse MyRectangle.Height <= 0 Then Exit Sub
+        g.FillEllipse(Brushes.Red, MyRectangle)
+        MyRectangle.Inflate(-3, -3)
+        Using MyPen As New Pen(Color.White, 2)
+            g.DrawLine(MyPen, MyRectangle.Left, MyRectangle.Top, MyRectangle.Right, MyRectangle.Bottom)
+            g.DrawLine(MyPen, MyRectangle.Left, MyRectangle.Bottom, MyRectangle.Right, MyRectangle.Top)
+        End Using
+    End Sub
+
+    '''<summary>
     ''' Draws the header text followed by any extra text
     '''</summary>
     Protected Overrides Sub DrawText(ByVal g As Graphics)

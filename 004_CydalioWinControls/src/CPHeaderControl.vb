@@ -322,7 +322,7 @@ Imports C1.Win.C1SuperTooltip
     ''' </summary>
     Protected Friend Overridable Sub Recalculate()
         Dim MyBorder As Integer = If(mvarDrawBorder, 1, 0)
-        Dim MyWidth As Integer = Math.Max(0, Me.Width - 2 * MyBorder)
+        Dim MyWidth As Integer = System.Math.Max(0, Me.Width - 2 * MyBorder)
         Dim MyTop As Integer = MyBorder
 
         If mvarCPHeaders IsNot Nothing Then
@@ -337,10 +337,10 @@ Imports C1.Win.C1SuperTooltip
         End If
 
         mvarPanelHeadersRect = New Rectangle(MyBorder, MyBorder, MyWidth, MyTop - MyBorder)
-        mvarPanelAreaRect = New Rectangle(MyBorder, MyTop, MyWidth, Math.Max(0, Me.Height - MyTop - MyBorder))
+        mvarPanelAreaRect = New Rectangle(MyBorder, MyTop, MyWidth, System.Math.Max(0, Me.Height - MyTop - MyBorder))
         mvarPanelRect = New Rectangle(mvarPanelAreaRect.X + mvarControlLeftOffset, mvarPanelAreaRect.Y + mvarControlTopOffset, _
-            Math.Max(0, mvarPanelAreaRect.Width - mvarControlLeftOffset - mvarControlRightOffset), _
-            Math.Max(0, mvarPanelAreaRect.Height - mvarControlTopOffset - mvarControlBottomOffset))
+            System.Math.Max(0, mvarPanelAreaRect.Width - mvarControlLeftOffset - mvarControlRightOffset), _
+            System.Math.Max(0, mvarPanelAreaRect.Height - mvarControlTopOffset - mvarControlBottomOffset))
     End Sub
 
     Protected Overridable Sub DoPaint(ByVal MyPaintEventArgs As PaintEventArgs)
@@ -1128,7 +1128,7 @@ Imports C1.Win.C1SuperTooltip
                 End If
             End If
 
-            Return LicenseEnum.License_2006
+            Return CType(0, LicenseEnum)
 
         End Get
     End Property

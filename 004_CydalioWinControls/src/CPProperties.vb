@@ -64,6 +64,18 @@ Public Enum SuperHeaderTypeEnum
     SHT_Silver_Inactive
     SHT_Black_Active
     SHT_Black_Inactive
+    SHT_Blue
+    SHT_Blue2
+    SHT_Blue3
+    SHT_Silver
+    SHT_Gold
+    SHT_Red
+    SHT_Yellow
+    SHT_KHAKI
+    SHT_Gray
+    SHT_Olive
+    SHT_OfficeXP
+    SHT_Office2
 End Enum
 
 #End Region

@@ -326,6 +326,59 @@ End Property
             End Try
         End If
     End Sub
+    ''' <summary>
+    ''' Lays the bar out and paints it: the background (the active look for the active header
+    ''' types, else BackColor1 shading into BackColor2 by GradientMode, plain BackColor1 for None),
+    ''' then the image placed by TextImageRelation inside ImageMargin, and the caption in the space
+    ''' left, inside TextMargin.
+    ''' </summary>
+    Protected Overridable Sub CalculateHeaderBounds(ByVal e As PaintEventArgs)
+        Dim MyImageSize As Size = If(Me.HasImage(), Me.img.Size, Size.Empty)
+        Dim MyImageBox As Size = If(Me.HasImage(), MyImageSize + mvarImageMargin.Size, Size.Empty)
+        Dim MyRest As Rectangle
+
+        mvarDrawBounds = Me.ClientRectangle
+        If mvarDrawBounds.Width <= 0 OrElse mvarDrawBounds.Height <= 0 Then Exit Sub
+
+        Select Case mvarSuperHeaderType
+            Case SuperHeaderTypeEnum.SHT_Dynamicdocument_Active, SuperHeaderTypeEnum.SHT_Designer_Active, SuperHeaderTypeEnum.SHT_Dashboard_Active, _
+                 SuperHeaderTypeEnum.SHT_StaticReport_Active, SuperHeaderTypeEnum.SHT_Layout_Active, SuperHeaderTypeEnum.SHT_Blue_Active, _
+                 SuperHeaderTypeEnum.SHT_Silver_Active, SuperHeaderTypeEnum.SHT_Black_Active
+                DrawActiveContent(e.Graphics, mvarDrawBounds)
+            Case Else
+                If mvarGradientMode = LinearGradientMode.None Then
+                    Using MyBrush As New SolidBrush(mvarBackColour1)
+                        e.Graphics.FillRectangle(MyBrush, mvarDrawBounds)
+                    End Using
+                Else
+                    Using MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(mvarDrawBounds, mvarBackColour1, mvarBackColour2, CType(mvarGradientMode, System.Drawing.Drawing2D.LinearGradientMode))
+                        e.Graphics.FillRectangle(MyBrush, mvarDrawBounds)
+                    End Using
+                End If
+        End Select
+
+        Select Case mvarTextImageRelation
+            Case TextImageRelation.ImageAboveText
+                mvarImageBounds = New Rectangle(mvarDrawBounds.X + (mvarDrawBounds.Width - MyImageSize.Width) \ 2, mvarDrawBounds.Y + mvarImageMargin.Top, MyImageSize.Width, MyImageSize.Height)
+                MyRest = New Rectangle(mvarDrawBounds.X, mvarDrawBounds.Y + MyImageBox.Height, mvarDrawBounds.Width, mvarDrawBounds.Height - MyImageBox.Height)
+            Case TextImageRelation.TextAboveImage
+                mvarImageBounds = New Rectangle(mvarDrawBounds.X + (mvarDrawBounds.Width - MyImageSize.Width) \ 2, mvarDrawBounds.Bottom - MyImageBox.Height + mvarImageMargin.Top, MyImageSize.Width, MyImageSize.Height)
+                MyRest = New Rectangle(mvarDrawBounds.X, mvarDrawBounds.Y, mvarDrawBounds.Width, mvarDrawBounds.Height - MyImageBox.Height)
+            Case TextImageRelation.TextBeforeImage
+                mvarImageBounds = New Rectangle(mvarDrawBounds.Right - MyImageBox.Width + mvarImageMargin.Left, mvarDrawBounds.Y + (mvarDrawBounds.Height - MyImageSize.Height) \ 2, MyImageSize.Width, MyImageSize.Height)
+                MyRest = New Rectangle(mvarDrawBounds.X, mvarDrawBounds.Y, mvarDrawBounds.Width - MyImageBox.Width, mvarDrawBounds.Height)
+            Case Else
+                mvarImageBounds = New Rectangle(mvarDrawBounds.X + mvarImageMargin.Left, mvarDrawBounds.Y + (mvarDrawBounds.Height - MyImageSize.Height) \ 2, MyImageSize.Width, MyImageSize.Height)
+                MyRest = New Rectangle(mvarDrawBounds.X + MyImageBox.Width, mvarDrawBounds.Y, mvarDrawBounds.Width - MyImageBox.Width, mvarDrawBounds.Height)
+        End Select
+
+        mvarTextBounds = New Rectangle(MyRest.X + mvarTextMargin.Left, MyRest.Y + mvarTextMargin.Top, _
+            System.Math.Max(0, MyRest.Width - mvarTextMargin.Horizontal), System.Math.Max(0, MyRest.Height - mvarTextMargin.Vertical))
+
+        DrawPicture(e.Graphics)
+        DrawText(e.Graphics)
+    End Sub
+
     Friend Overridable Function HasImage() As Boolean
         Return If(Me.img Is Nothing, False, True)
     End Function

@@ -12,8 +12,8 @@ Public Class DrawHelperRect
     Private P_W As Integer ' the width in the twip system for the rectangle 
     Private P_Name As String
     ''' <summary>
-    ''' X2 and Y2 are stored, not derived: setting X or W leaves X2 unchanged, so with X 100 and W
-    ''' 50 the caller must set X2 to 150 itself.
+    ''' Right and Bottom are stored, not derived: setting Left or Width leaves Right unchanged, so with Left 100 and Width
+    ''' 50 the caller must set Right to 150 itself.
     ''' </summary>
     Private P_X2 As Integer
     Private P_Y2 As Integer
@@ -34,7 +34,7 @@ Public Class DrawHelperRect
     End Sub
 
     <DescriptionAttribute("The left location of the fake control."), CategoryAttribute("Layout")> _
-    Public Property X() As Integer
+    Public Property Left() As Integer
         Get
             Return P_X
         End Get
@@ -43,7 +43,7 @@ Public Class DrawHelperRect
         End Set
     End Property
     <DescriptionAttribute("The top location of the fake control."), CategoryAttribute("Layout")> _
-    Public Property Y() As Integer
+    Public Property Top() As Integer
         Get
             Return P_Y
         End Get
@@ -52,7 +52,7 @@ Public Class DrawHelperRect
         End Set
     End Property
     <DescriptionAttribute("The height of the fake control."), CategoryAttribute("Layout")> _
-    Public Property H() As Integer
+    Public Property Height() As Integer
         Get
             Return P_H
         End Get
@@ -62,7 +62,7 @@ Public Class DrawHelperRect
     End Property
     <CategoryAttribute("Layout"), _
        DescriptionAttribute("The width of the fake control.")> _
-           Public Property W() As Integer
+           Public Property Width() As Integer
         Get
             Return P_W
         End Get
@@ -80,7 +80,7 @@ Public Class DrawHelperRect
         End Set
     End Property
     <DescriptionAttribute("The left + width of the fake control."), CategoryAttribute("Layout")> _
-    Public Property X2() As Integer
+    Public Property Right() As Integer
         Get
             Return P_X2
         End Get
@@ -89,7 +89,7 @@ Public Class DrawHelperRect
         End Set
     End Property
     <DescriptionAttribute("The top + height of the fake control."), CategoryAttribute("Layout")> _
-    Public Property Y2() As Integer
+    Public Property Bottom() As Integer
         Get
             Return P_Y2
         End Get

@@ -19,6 +19,19 @@ Partial Public Class SmartPanel
         Me.New(MySmartPanelViewer.ColorSchema)
         mvarSmartPanelViewer = MySmartPanelViewer
      End Sub
+     Public Sub New()
+        MyBase.New()
+     End Sub
+     Public Sub New(ByVal MyColorSchema As Cydalio.Common.Constants.ColorSchemaEnum)
+        MyBase.New()
+        Me.ColorSchema = MyColorSchema
+     End Sub
+     ''' <summary>
+     ''' The share of the viewer this panel asks for, in percent; ArrangePanels applies the
+     ''' shares when together they make about 100.
+     ''' </summary>
+     <System.ComponentModel.Browsable(False)> _
+     Public Property Satellite_W() As Integer
      Private mvarSmartPanelViewer As SmartPanelViewer
      <System.ComponentModel.Browsable(False)> _
      Public Property SmartPanelViewer() As SmartPanelViewer

@@ -93,12 +93,12 @@ Partial Public Class SmartPanelGrouper
     End Sub
     Protected Overridable Sub OnInsertedPanel(ByVal MyIndex As Integer, ByVal MyLevel As SmartPanelViewer)
         If MyLevel Is Nothing Then Return
-        AddSelection(MyLevel)
+        AddSmartPanelViewer(MyLevel)
     End Sub
     Protected Overridable Sub OnRemovingPanel(ByVal MyIndex As Integer, ByVal MyLevel As SmartPanelViewer)
         If MyLevel Is Nothing Then Return
         ' Runs before the panel leaves the collection, so its index is still valid here.
-        RemoveSelection(MyLevel, MyIndex)
+        RemoveSmartPanelViewer(MyLevel, MyIndex)
     End Sub
     Protected Overridable Sub OnRemovedPanel(ByVal MyIndex As Integer, ByVal MyLevel As SmartPanelViewer)
         If MyLevel Is Nothing Then Return
@@ -154,9 +154,9 @@ Partial Public Class SmartPanelGrouper
             i += 1
             ' The share is measured against the space left after the dividers. For example, 31 /
             ' 92 = 33.70%, so the shares total about 100.
-            p.Percentage = CDec(p.Width) / CDec(x)
-            p.Percentage *= 100
-            p.Percentage = Math.Round(p.Percentage, 2)
+            p.PanelPercent = CDec(p.Width) / CDec(x)
+            p.PanelPercent *= 100
+            p.PanelPercent = System.Math.Round(p.PanelPercent, 2)
         Next
     End Sub
     Protected Overridable Sub ResetPanesVertical()
@@ -195,9 +195,9 @@ Partial Public Class SmartPanelGrouper
             mvarDrawRects(i).Bottom = iPanelTop + iPanelHeight + 4
             iPanelTop = iPanelTop + iPanelHeight + 4
             i += 1
-            p.Percentage = CDec(p.Height) / CDec(x)
-            p.Percentage *= 100
-            p.Percentage = Math.Round(p.Percentage, 2)
+            p.PanelPercent = CDec(p.Height) / CDec(x)
+            p.PanelPercent *= 100
+            p.PanelPercent = System.Math.Round(p.PanelPercent, 2)
         Next
     End Sub
 

@@ -9,7 +9,7 @@ Partial Public Class SmartPanelGrouper
 #Region "Events"
 #Region "SmartPanelGroup"
     Protected Overridable Sub Recalculate()
-        Recalculate(False)
+        RecalculatePanes(False)
     End Sub
     Protected Overridable Sub RecalculateHorizontal()
         Dim GroupHeight As Integer, i As Integer, GroupWidth As Integer
@@ -39,8 +39,8 @@ Partial Public Class SmartPanelGrouper
                 End If
                 MyPoint = New Point(xCurrent, yCurrent)
                 MySize = New Size(GroupWidth, GroupHeight)
-                TempMySmartPanel.DockingPosition = MyPoint
-                TempMySmartPanel.ResizeBounds = MySize
+                TempMySmartPanel.Location = MyPoint
+                TempMySmartPanel.Size = MySize
                 ' One splitter rectangle is made per panel, so the last one lies just past the
                 ' final panel.
                 mvarDrawRects(i) = New DrawHelperRect()
@@ -58,14 +58,14 @@ Partial Public Class SmartPanelGrouper
                 ' Percentages apply to the space left after splitters. For example, 25% of 492 is
                 ' 123. If the percentages total over 100, the later panels are clipped at the
                 ' edge.
-                GroupWidth = CInt(AvailableWidth * TempMySmartPanel.Percentage / 100)
+                GroupWidth = CInt(AvailableWidth * TempMySmartPanel.PanelPercent / 100)
                 If xCurrent + GroupWidth > Me.mvarPanelRect.Right Then
                     GroupWidth = Me.mvarPanelRect.Right - xCurrent
                 End If
                 MyPoint = New Point(xCurrent, yCurrent)
                 MySize = New Size(GroupWidth, GroupHeight)
-                TempMySmartPanel.DockingPosition = MyPoint
-                TempMySmartPanel.ResizeBounds = MySize
+                TempMySmartPanel.Location = MyPoint
+                TempMySmartPanel.Size = MySize
                 mvarDrawRects(i) = New DrawHelperRect()
                 mvarDrawRects(i).Left = xCurrent + GroupWidth
                 mvarDrawRects(i).Top = yCurrent
@@ -104,8 +104,8 @@ Partial Public Class SmartPanelGrouper
                 End If
                 p = New Point(xCurrent, yCurrent)
                 s = New Size(GroupWidth, GroupHeight)
-                TempMySmartPanel.DockingPosition = p
-                TempMySmartPanel.ResizeBounds = s
+                TempMySmartPanel.Location = p
+                TempMySmartPanel.Size = s
                 mvarDrawRects(i) = New DrawHelperRect()
                 mvarDrawRects(i).Left = xCurrent
                 mvarDrawRects(i).Top = yCurrent + GroupHeight
@@ -120,14 +120,14 @@ Partial Public Class SmartPanelGrouper
             For Each TempMySmartPanel In Me.mvarSmartGroups
                 ' Percentages apply to the height left after splitters. If they total over 100,
                 ' the later panels are clipped at the bottom.
-                GroupHeight = CInt(AvailableHeight * TempMySmartPanel.Percentage / 100)
+                GroupHeight = CInt(AvailableHeight * TempMySmartPanel.PanelPercent / 100)
                 If yCurrent + GroupHeight > Me.mvarPanelRect.Bottom Then
                     GroupHeight = Me.mvarPanelRect.Bottom - yCurrent
                 End If
                 p = New Point(xCurrent, yCurrent)
                 s = New Size(GroupWidth, GroupHeight)
-                TempMySmartPanel.DockingPosition = p
-                TempMySmartPanel.ResizeBounds = s
+                TempMySmartPanel.Location = p
+                TempMySmartPanel.Size = s
                 mvarDrawRects(i) = New DrawHelperRect()
                 mvarDrawRects(i).Left = xCurrent
                 mvarDrawRects(i).Top = yCurrent + GroupHeight
@@ -152,7 +152,7 @@ Partial Public Class SmartPanelGrouper
             ' A splitter goes in before every panel except the first. This keeps the
             ' panel/splitter alternation that RemoveSmartPanelViewer's index arithmetic relies on.
             If Me.Controls.Count > 0 Then
-                Sptr = New SmartPanelSplitter(SplitterSize, Me)
+                Sptr = New SmartPanelSplitter(SplitterbarSize, Me)
                 Me.Controls.Add(Sptr)
             End If
             Me.Controls.Add(MySmartPanel)
@@ -173,10 +173,10 @@ Partial Public Class SmartPanelGrouper
                 Exit Sub
             Else
                 If Me.Controls.Contains(MySmartViewer) Then
-                    If MySmartViewer.Panes IsNot Nothing AndAlso MySmartViewer.Panes.Count > 0 Then
+                    If MySmartViewer.SmartPanels IsNot Nothing AndAlso MySmartViewer.SmartPanels.Count > 0 Then
                         ' The viewer's panes are cleared before the viewer is taken out of
                         ' Controls.
-                        MySmartViewer.Panes.Clear()
+                        MySmartViewer.SmartPanels.Clear()
                     End If
                     ' A lone panel has no splitter beside it, so only that one control is removed.
                     If Me.Controls.Count = 1 Then

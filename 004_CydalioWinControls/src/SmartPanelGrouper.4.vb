@@ -105,7 +105,7 @@ Partial Public Class SmartPanelGrouper
 
     Public Sub EndResizeOperation(ByVal MySuperResizeBar As Cydalio.Win.Controls.ResizeBar, ByVal delta As Integer) Implements IResizeSource.EndResizeOperation
         Dim oNextControl As SmartPanelViewer
-        Dim iChildIndex As Integer = Me.SmartPanelCollection.IndexOf(MySuperResizeBar)
+        Dim iChildIndex As Integer = Me.Controls.IndexOf(MySuperResizeBar)
         Dim bMoveDown As Boolean
         Dim oPreviousControl As SmartPanelViewer
 
@@ -114,16 +114,16 @@ Partial Public Class SmartPanelGrouper
 
         ' GetType Is compares exact types, so a subclass of SmartPanelViewer is not accepted
         ' as a neighbour.
-        bMoveDown = Me.SmartPanelCollection(iChildIndex - 1) IsNot Nothing AndAlso Me.SmartPanelCollection(iChildIndex - 1).GetType Is GetType(SmartPanelViewer)
+        bMoveDown = Me.Controls(iChildIndex - 1) IsNot Nothing AndAlso Me.Controls(iChildIndex - 1).GetType Is GetType(SmartPanelViewer)
 
         If (bMoveDown) Then
-            oPreviousControl = Me.SmartPanelCollection(iChildIndex - 1)
+            oPreviousControl = Me.Controls(iChildIndex - 1)
         End If
 
-        bMoveDown = Me.SmartPanelCollection(iChildIndex + 1) IsNot Nothing AndAlso Me.SmartPanelCollection(iChildIndex + 1).GetType Is GetType(SmartPanelViewer)
+        bMoveDown = Me.Controls(iChildIndex + 1) IsNot Nothing AndAlso Me.Controls(iChildIndex + 1).GetType Is GetType(SmartPanelViewer)
 
         If (bMoveDown) Then
-            oNextControl = Me.SmartPanelCollection(iChildIndex + 1)
+            oNextControl = Me.Controls(iChildIndex + 1)
         End If
 
         ' bMoveDown is reused here to mean that both neighbours were found. A bar without a
@@ -136,14 +136,14 @@ Partial Public Class SmartPanelGrouper
 
         ' The drag delta goes to ReSizeBoundProcedure with the panels before and after the
         ' bar, in that order.
-        ReSizeBoundProcedure(oPreviousControl, oNextControl, MySuperResizeBar, delta)
+        DeltaPaneSpace(oPreviousControl, oNextControl, MySuperResizeBar, delta)
     End Sub
 
 
     Public ReadOnly Property ResizeBarColor() As Color Implements IResizeSource.ResizeBarColor
         Get
             Dim oColor As Color
-            Select Case ColorScheme
+            Select Case ColorSchema
                 Case ColorSchemaEnum.NET2003
                     oColor = NET2003ResizeBarColor
                 Case ColorSchemaEnum.VS2005
@@ -189,18 +189,18 @@ Partial Public Class SmartPanelGrouper
         oPreviousControl = Nothing
         oNextControl = Nothing
 
-        iIndex = Me.SmartPanelCollection.IndexOf(MySuperResizeBar)
+        iIndex = Me.Controls.IndexOf(MySuperResizeBar)
 
-        bMoveDown = Me.SmartPanelCollection(iIndex - 1) IsNot Nothing AndAlso Me.SmartPanelCollection(iIndex - 1).GetType Is GetType(SmartPanelViewer)
+        bMoveDown = Me.Controls(iIndex - 1) IsNot Nothing AndAlso Me.Controls(iIndex - 1).GetType Is GetType(SmartPanelViewer)
 
         If (bMoveDown) Then
-            oPreviousControl = Me.SmartPanelCollection(iIndex - 1)
+            oPreviousControl = Me.Controls(iIndex - 1)
         End If
 
-        bMoveDown = Me.SmartPanelCollection(iIndex + 1) IsNot Nothing AndAlso Me.SmartPanelCollection(iIndex + 1).GetType Is GetType(SmartPanelViewer)
+        bMoveDown = Me.Controls(iIndex + 1) IsNot Nothing AndAlso Me.Controls(iIndex + 1).GetType Is GetType(SmartPanelViewer)
 
         If (bMoveDown) Then
-            oNextControl = Me.SmartPanelCollection(iIndex + 1)
+            oNextControl = Me.Controls(iIndex + 1)
         End If
 
         bMoveDown = oPreviousControl IsNot Nothing AndAlso oNextControl IsNot Nothing

@@ -77,9 +77,9 @@ Partial Public Class SmartPanelGrouper
                 mvarHeight = Me.mvarPanelRect.Height - (Me.mvarSmartGroups.Count - 1) * Me.mvarSplitterbarSize
 
                 For Each MyPane In Me.mvarSmartGroups
-                    MyPane.ActualPercentage = CDec(MyPane.Height) / CDec(mvarHeight)
-                    MyPane.ActualPercentage *= 100
-                    MyPane.ActualPercentage = Math.Round(MyPane.ActualPercentage, 2)
+                    MyPane.PanelPercent = CDec(MyPane.Height) / CDec(mvarHeight)
+                    MyPane.PanelPercent *= 100
+                    MyPane.PanelPercent = System.Math.Round(MyPane.PanelPercent, 2)
                 Next
 
             Case PanelDirectionEnum.Horizontal
@@ -109,9 +109,9 @@ Partial Public Class SmartPanelGrouper
                 mvarHeight = Me.mvarPanelRect.Width - (Me.mvarSmartGroups.Count - 1) * Me.mvarSplitterbarSize
 
                 For Each MyPane In Me.mvarSmartGroups
-                    MyPane.ActualPercentage = CDec(MyPane.Width) / CDec(mvarHeight)
-                    MyPane.ActualPercentage *= 100
-                    MyPane.ActualPercentage = Math.Round(MyPane.ActualPercentage, 2)
+                    MyPane.PanelPercent = CDec(MyPane.Width) / CDec(mvarHeight)
+                    MyPane.PanelPercent *= 100
+                    MyPane.PanelPercent = System.Math.Round(MyPane.PanelPercent, 2)
                 Next
 
             Case Else
@@ -151,7 +151,7 @@ Partial Public Class SmartPanelGrouper
             Exit Sub
         End If
 
-        myNow = Me.DoDesignMode
+        myNow = Me.DesignMode
 
         ' At design time, a click on a pane makes it the designer's selection. If panes overlap,
         ' the last one containing the point wins.
@@ -264,11 +264,11 @@ Partial Public Class SmartPanelGrouper
             For Each MyPane In Me.mvarSmartGroups
                 ' A single pane with zero percentage aborts the whole arrangement, leaving every
                 ' ActualPercentage as it was.
-                If MyPane.Percentage = 0 Then
+                If MyPane.PanelPercent = 0 Then
                     Exit Sub
                 End If
 
-                MyFirstPaneHeight += MyPane.Percentage
+                MyFirstPaneHeight += CInt(MyPane.PanelPercent)
 
             Next
 
@@ -290,7 +290,7 @@ Partial Public Class SmartPanelGrouper
 
             For Each MyPane In Me.mvarSmartGroups
 
-                MyPane.ActualPercentage = MyPane.Percentage
+                MyPane.PanelPercent = MyPane.PanelPercent
 
             Next
 
@@ -333,22 +333,22 @@ Partial Public Class SmartPanelGrouper
             ' still changes.
             Select Case Me.ColorSchema
                 Case Constants.ColorSchemaEnum.Blue
-                    Me.BackColor = Constants.BlueSchemaColor
+                    Me.BackColor = SchemaColors.BlueSchemaColor
                 Case Constants.ColorSchemaEnum.Black
-                    Me.BackColor = Constants.BlackSchemaColor
+                    Me.BackColor = SchemaColors.BlackSchemaColor
                 Case Constants.ColorSchemaEnum.Silver
-                    Me.BackColor = Constants.SilverSchemaColor
+                    Me.BackColor = SchemaColors.SilverSchemaColor
                 Case Constants.ColorSchemaEnum.Olive
-                    Me.BackColor = Constants.OliveSchemaColor
+                    Me.BackColor = SchemaColors.OliveSchemaColor
                 Case Constants.ColorSchemaEnum.Green
-                    Me.BackColor = Constants.GreenSchemaColor
+                    Me.BackColor = SchemaColors.GreenSchemaColor
                 Case Constants.ColorSchemaEnum.Orange
-                    Me.BackColor = Constants.OrangeSchemaColor
+                    Me.BackColor = SchemaColors.OrangeSchemaColor
             End Select
 
             ' Splitters are recoloured only when there are at least two groups and three child
             ' controls.
-            HasValue = Me.SmartGroups.Count >= 2 AndAlso Me.Controls.Count >= 3
+            HasValue = Me.SmartPanelGroups.Count >= 2 AndAlso Me.Controls.Count >= 3
 
             If HasValue = False Then
                 Exit Property

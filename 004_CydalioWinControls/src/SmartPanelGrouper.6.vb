@@ -87,8 +87,8 @@ Partial Public Class SmartPanelGrouper
             If _IsSet Then
                 Return CType(ctrlFrm, Cydalio.Common.ILicense).License
             Else
-                ' Unknown is returned when no hosting form supplies a licence level.
-                Return Cydalio.Common.Constants.LicenseEnum.Unknown
+                ' No edition (0) is returned when no hosting form supplies a licence level.
+                Return CType(0, Cydalio.Common.Constants.LicenseEnum)
             End If
         End Get
     End Property

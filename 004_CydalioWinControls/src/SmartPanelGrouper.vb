@@ -76,12 +76,12 @@ Partial Public Class SmartPanelGrouper
     ' The groups and their handlers must exist before ResetPanes runs. The SmartPanelGroups
     ' getter attaches the same six handlers, so both lists must be kept in step.
     mvarSmartGroups = New SmartPanelGroups(Me)
-    AddHandler mvarSmartGroups.ClearingPanels, AddressOf OnClearingPanels
-    AddHandler mvarSmartGroups.ClearedPanels, AddressOf OnClearedPanels
-    AddHandler mvarSmartGroups.InsertingPanel, AddressOf OnInsertingPanel
-    AddHandler mvarSmartGroups.InsertedPanel, AddressOf OnInsertedPanel
-    AddHandler mvarSmartGroups.RemovingPanel, AddressOf OnRemovingPanel
-    AddHandler mvarSmartGroups.RemovedPanel, AddressOf OnRemovedPanel
+    AddHandler mvarSmartGroups.Clearing, AddressOf OnClearingPanels
+    AddHandler mvarSmartGroups.Cleared, AddressOf OnClearedPanels
+    AddHandler mvarSmartGroups.Inserting, AddressOf OnInsertingPanel
+    AddHandler mvarSmartGroups.Inserted, AddressOf OnInsertedPanel
+    AddHandler mvarSmartGroups.Removing, AddressOf OnRemovingPanel
+    AddHandler mvarSmartGroups.Removed, AddressOf OnRemovedPanel
 
     ResetPanes(False)
 
@@ -94,12 +94,12 @@ Partial Public Class SmartPanelGrouper
     If disposing Then
       Try
         If Not (mvarSmartGroups Is Nothing) Then
-          RemoveHandler mvarSmartGroups.ClearingPanels, AddressOf OnClearingPanels
-          RemoveHandler mvarSmartGroups.ClearedPanels, AddressOf OnClearedPanels
-          RemoveHandler mvarSmartGroups.InsertingPanel, AddressOf OnInsertingPanel
-          RemoveHandler mvarSmartGroups.InsertedPanel, AddressOf OnInsertedPanel
-          RemoveHandler mvarSmartGroups.RemovingPanel, AddressOf OnRemovingPanel
-          RemoveHandler mvarSmartGroups.RemovedPanel, AddressOf OnRemovedPanel
+          RemoveHandler mvarSmartGroups.Clearing, AddressOf OnClearingPanels
+          RemoveHandler mvarSmartGroups.Cleared, AddressOf OnClearedPanels
+          RemoveHandler mvarSmartGroups.Inserting, AddressOf OnInsertingPanel
+          RemoveHandler mvarSmartGroups.Inserted, AddressOf OnInsertedPanel
+          RemoveHandler mvarSmartGroups.Removing, AddressOf OnRemovingPanel
+          RemoveHandler mvarSmartGroups.Removed, AddressOf OnRemovedPanel
           mvarSmartGroups.Clear()
         End If
       Catch ex As Exception
@@ -220,12 +220,12 @@ Partial Public Class SmartPanelGrouper
         'Add the smart panel groups.
         mvarSmartGroups = New SmartPanelGroups(Me)
         'Add event handlers for the collection changes.
-        AddHandler mvarSmartGroups.ClearingPanels, AddressOf OnClearingPanels
-        AddHandler mvarSmartGroups.ClearedPanels, AddressOf OnClearedPanels
-        AddHandler mvarSmartGroups.InsertingPanel, AddressOf OnInsertingPanel
-        AddHandler mvarSmartGroups.InsertedPanel, AddressOf OnInsertedPanel
-        AddHandler mvarSmartGroups.RemovingPanel, AddressOf OnRemovingPanel
-        AddHandler mvarSmartGroups.RemovedPanel, AddressOf OnRemovedPanel
+        AddHandler mvarSmartGroups.Clearing, AddressOf OnClearingPanels
+        AddHandler mvarSmartGroups.Cleared, AddressOf OnClearedPanels
+        AddHandler mvarSmartGroups.Inserting, AddressOf OnInsertingPanel
+        AddHandler mvarSmartGroups.Inserted, AddressOf OnInsertedPanel
+        AddHandler mvarSmartGroups.Removing, AddressOf OnRemovingPanel
+        AddHandler mvarSmartGroups.Removed, AddressOf OnRemovedPanel
       End If
       Return mvarSmartGroups
     End Get

@@ -163,7 +163,7 @@ Friend Class SmartPanelGrouperDesigner
 		Dim pt As Point
 		Dim ptScreen As Point
 		Select Case m.Msg
-			Case Win32.WM_MOUSEMOVE
+			Case &H200 'WM_MOUSEMOVE
 				Dim lParam As IntPtr = m.LParam
 				nOld = lParam.ToInt32()
 				' lParam holds X in the low 16 bits and Y in the high 16 bits. For example,
@@ -192,7 +192,7 @@ Friend Class SmartPanelGrouperDesigner
 					Exit Sub
 				End If
 
-			Case Win32.WM_LBUTTONDOWN
+			Case &H201 'WM_LBUTTONDOWN
 				Dim lParam As IntPtr = m.LParam
 				nOld = lParam.ToInt32()
 				pt = New Point(nOld Mod 65536, nOld \ 65536)

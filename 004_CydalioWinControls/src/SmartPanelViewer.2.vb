@@ -14,7 +14,7 @@ Partial Public Class SmartPanelViewer
     Public Property ID As String
         Get
             If String.IsNullOrEmpty(mvarID) Then
-                mvarID = GetNewID(False, True)
+                mvarID = Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
             End If
             Return mvarID
         End Get
@@ -29,7 +29,7 @@ Partial Public Class SmartPanelViewer
             If Me.Previous Is Nothing Then
                 Return Me
             Else
-                Return Me.Panels.First
+                Return Me.SmartPanelGrouper.FirstGroup
             End If
 
         End Get
@@ -40,7 +40,7 @@ Partial Public Class SmartPanelViewer
             If Me.Next Is Nothing Then
                 Return Me
             Else
-                Return Me.Panels.Last
+                Return Me.SmartPanelGrouper.LastGroup
             End If
         End Get
     End Property
@@ -51,7 +51,7 @@ Partial Public Class SmartPanelViewer
             If Me.Parent Is Nothing Then
                 Return Me
             Else
-                Return Me.Panels.Next(Me)
+                Return Me.SmartPanelGrouper.NextGroup(Me)
             End If
         End Get
     End Property
@@ -61,23 +61,23 @@ Partial Public Class SmartPanelViewer
             If Me.Parent Is Nothing Then
                 Return Me
             Else
-                Return Me.Panels.Previous(Me)
+                Return Me.SmartPanelGrouper.PreviousGroup(Me)
             End If
         End Get
     End Property
 
     Public ReadOnly Property FirstPanel As SmartPanel
         Get
-            If Me.Panel Is Nothing Then Return Nothing
+            If Me.SmartPanels Is Nothing Then Return Nothing
             ' With no panels the getter falls through and yields Nothing.
-            If Me.Panel.Count > 0 Then Return Me.Panel.Item(0)
+            If Me.SmartPanels.Count > 0 Then Return Me.SmartPanels.Item(0)
         End Get
     End Property
 
     Public ReadOnly Property LastPanel As SmartPanel
         Get
-            If Me.Panel Is Nothing Then Return Nothing
-            If Me.Panel.Count > 0 Then Return Me.Panel.Item(Me.Panel.Count - 1)
+            If Me.SmartPanels Is Nothing Then Return Nothing
+            If Me.SmartPanels.Count > 0 Then Return Me.SmartPanels.Item(Me.SmartPanels.Count - 1)
         End Get
     End Property
 
@@ -87,17 +87,17 @@ Partial Public Class SmartPanelViewer
     Default Public ReadOnly Property NextPanel(ByVal MyPanel As SmartPanel) As SmartPanel
         Get
             If MyPanel Is Nothing Then Return Nothing
-            If Me.Panel Is Nothing Then Return Nothing
-            If Me.Panel.Count = 0 Then Return Nothing
+            If Me.SmartPanels Is Nothing Then Return Nothing
+            If Me.SmartPanels.Count = 0 Then Return Nothing
             Dim i As Integer
             Dim Found As Boolean
             ' Matches by reference and stops at the first match. A panel that is not in the
             ' list, or is the last one, gives Nothing; there is no wrap-around.
-            For i = 0 To Me.Panel.Count - 1
-                Found = (Me.Panel.Item(i) Is MyPanel)
+            For i = 0 To Me.SmartPanels.Count - 1
+                Found = (Me.SmartPanels.Item(i) Is MyPanel)
                 If Found Then
-                    If i < Me.Panel.Count - 1 Then
-                        Return Me.Panel.Item(i + 1)
+                    If i < Me.SmartPanels.Count - 1 Then
+                        Return Me.SmartPanels.Item(i + 1)
                     Else
                         Return Nothing
                     End If
@@ -110,17 +110,17 @@ Partial Public Class SmartPanelViewer
     Public ReadOnly Property PreviousPanel(ByVal MyPanel As SmartPanel) As SmartPanel
         Get
             If MyPanel Is Nothing Then Return Nothing
-            If Me.Panel Is Nothing Then Return Nothing
-            If Me.Panel.Count = 0 Then Return Nothing
+            If Me.SmartPanels Is Nothing Then Return Nothing
+            If Me.SmartPanels.Count = 0 Then Return Nothing
             Dim i As Integer
             Dim Found As Boolean
             ' Scans from the end, so a panel listed twice resolves by its last occurrence, and
             ' the first panel gives Nothing.
-            For i = Me.Panel.Count - 1 To 0 Step -1
-                Found = (Me.Panel.Item(i) Is MyPanel)
+            For i = Me.SmartPanels.Count - 1 To 0 Step -1
+                Found = (Me.SmartPanels.Item(i) Is MyPanel)
                 If Found Then
                     If i > 0 Then
-                        Return Me.Panel.Item(i - 1)
+                        Return Me.SmartPanels.Item(i - 1)
                     Else
                         Return Nothing
                     End If
@@ -134,7 +134,7 @@ Partial Public Class SmartPanelViewer
     End Sub
 
     Protected Overridable Sub OnClearedPanels()
-        Me.ClearControls()
+        MyBase.Controls.Clear()
         ' SelectionChanging is raised before the selection is emptied, so handlers still see
         ' the old selection, and SelectionChanged after it.
         Me.OnSelectionChanging(EventArgs.Empty)
@@ -149,7 +149,7 @@ Partial Public Class SmartPanelViewer
 
     Protected Overridable Sub OnInsertedPanel(ByVal MyIndex As Integer, ByVal MyPanel As SmartPanel)
         If MyPanel Is Nothing Then Exit Sub
-        Me.InsertPanel(MyPanel)
+        Me.AddPanel(MyPanel)
     End Sub
 
     Protected Overridable Sub OnRemovingPanel(ByVal MyIndex As Integer, ByVal MyPanel As SmartPanel)

@@ -88,11 +88,11 @@ Partial Public Class SmartPanelViewer
 
             ' The share is the panel's actual width as a percentage of the width left after
             ' splitters, rounded to two decimals, e.g. 97 / 292 = 33.22.
-            tmpSmartPanel.PanelSplit = CDec(tmpSmartPanel.Width) / CDec(tmpTotalWidth)
+            tmpSmartPanel.PanelPercent = CDec(tmpSmartPanel.Width) / CDec(tmpTotalWidth)
             With tmpSmartPanel
-                .PanelSplit = .PanelSplit * 100
+                .PanelPercent = .PanelPercent * 100
             End With
-            tmpSmartPanel.PanelSplit = Math.Round(tmpSmartPanel.PanelSplit, 2)
+            tmpSmartPanel.PanelPercent = System.Math.Round(tmpSmartPanel.PanelPercent, 2)
         Next
     End Sub
 
@@ -152,11 +152,11 @@ Partial Public Class SmartPanelViewer
             tmpY = CType(tmpY + (tmpHeight + 4), Integer)
             j += 1
 
-            tmpSmartPanel.PanelSplit = CDec(tmpSmartPanel.Height) / CDec(tmpTotalHeight)
+            tmpSmartPanel.PanelPercent = CDec(tmpSmartPanel.Height) / CDec(tmpTotalHeight)
             With tmpSmartPanel
-                .PanelSplit = .PanelSplit * 100
+                .PanelPercent = .PanelPercent * 100
             End With
-            tmpSmartPanel.PanelSplit = Math.Round(tmpSmartPanel.PanelSplit, 2)
+            tmpSmartPanel.PanelPercent = System.Math.Round(tmpSmartPanel.PanelPercent, 2)
         Next
     End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class SmartPanelViewer
         For Each tmpSmartPanel In mvarSmartPanels
             ' The width comes from the stored share, e.g. 292 * 33.22 / 100 = 97.0, so 97. Shares
             ' that add up to more than 100 are cut off at the right edge.
-            tmpWidth = CInt(tmpTotalWidth * tmpSmartPanel.PanelSplit / 100)
+            tmpWidth = CInt(tmpTotalWidth * tmpSmartPanel.PanelPercent / 100)
 
             tmpOverHead = (tmpX + tmpWidth) > mvarPanelRect.Right
             If tmpOverHead Then

@@ -68,7 +68,7 @@ Partial Public Class SmartPanelViewer
             For Each MySmartPanel In mvarSmartPanels
                 ' The percentage applies to the height left after the splitter gaps. With 292
                 ' pixels left, a 25% panel gets CInt(292 * 25 / 100) = 73.
-                pszRowHeight = CInt(cHeight * MySmartPanel.PercentageHeight / 100)
+                pszRowHeight = CInt(cHeight * MySmartPanel.PanelPercent / 100)
                 If cTop + pszRowHeight > mvarPanelRect.Bottom Then
                     pszRowHeight = mvarPanelRect.Bottom - cTop
                 End If
@@ -106,7 +106,7 @@ Partial Public Class SmartPanelViewer
             ' alternates panel, splitter, panel, so panel k sits at index 2k and its splitter
             ' at 2k - 1.
             If Me.Controls.Count > 0 Then
-                MySmartPanelSplitter = New SmartPanelSplitter(Me.Panels, Me)
+                MySmartPanelSplitter = New SmartPanelSplitter(Me.SplitterbarSize, Me)
                 Me.Controls.Add(MySmartPanelSplitter)
             End If
             Me.Controls.Add(MySmartPanel)
@@ -321,7 +321,7 @@ Partial Public Class SmartPanelViewer
 
         ' A resize needs panels on both sides of the bar.
         If TempPreviousPanel IsNot Nothing AndAlso TempSmartPanel IsNot Nothing Then
-            Me.ResizeSmartPanelRow(TempPreviousPanel, TempSmartPanel, MySuperResizeBar, delta)
+            Me.DeltaPaneSpace(TempPreviousPanel, TempSmartPanel, MySuperResizeBar, delta)
         End If
     End Sub
 

@@ -179,14 +179,14 @@ Partial Public Class SmartPanelViewer
                         ' Each share is size divided by the base, scaled to a percentage and
                         ' rounded to two decimals. Example: height 150 of 600 gives 0.25, then
                         ' 25.00.
-                        mvarSplitter.Offset = CDec(mvarSplitter.Height) / mvarTotalSize
+                        mvarSplitter.PanelPercent = CDec(mvarSplitter.Height) / mvarTotalSize
 
                         ' mvarPrev refers to the same panel, so the scaling by 100 changes
                         ' this panel's Offset.
                         mvarPrev = mvarSplitter
-                        mvarPrev.Offset = mvarPrev.Offset * 100
+                        mvarPrev.PanelPercent = mvarPrev.PanelPercent * 100
 
-                        mvarSplitter.Offset = Math.Round(mvarSplitter.Offset, 2)
+                        mvarSplitter.PanelPercent = System.Math.Round(mvarSplitter.PanelPercent, 2)
                     Next
                 End If
 
@@ -211,12 +211,12 @@ Partial Public Class SmartPanelViewer
                     mvarTotalSize = mvarPanelRect.Width - (mvarSmartPanels.Count - 1) * mvarSplitterbarSize
 
                     For Each mvarSuperPanel In mvarSmartPanels
-                        mvarSuperPanel.Offset = CDec(mvarSuperPanel.Width) / mvarTotalSize
+                        mvarSuperPanel.PanelPercent = CDec(mvarSuperPanel.Width) / mvarTotalSize
 
                         mvarPrev = mvarSuperPanel
-                        mvarPrev.Offset = mvarPrev.Offset * 100
+                        mvarPrev.PanelPercent = mvarPrev.PanelPercent * 100
 
-                        mvarSuperPanel.Offset = Math.Round(mvarSuperPanel.Offset, 2)
+                        mvarSuperPanel.PanelPercent = System.Math.Round(mvarSuperPanel.PanelPercent, 2)
                     Next
                 End If
 

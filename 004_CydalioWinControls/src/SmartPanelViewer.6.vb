@@ -74,7 +74,7 @@ Partial Public Class SmartPanelViewer
             ' Sizes are copied only after the whole set has passed the checks, so panels are
             ' never left partly resized.
             For Each Panel As SmartPanel In mvarSmartPanels
-                Panel.SizePercent = Panel.Satellite_W
+                Panel.PanelPercent = Panel.Satellite_W
 
             Next Panel
 
@@ -107,13 +107,13 @@ Partial Public Class SmartPanelViewer
                             Me.BackColor = SkinColorConstants.BackColor_Silver2007()
 
                         Case ColorSchemaEnum.Blue2003
-                            Me.BackColor = SkinColorConstants.BackColor_Blue2003()
+                            Me.BackColor = SchemaColors.BackColor_Blue2003
 
                         Case ColorSchemaEnum.OutOfOffice2003
-                            Me.BackColor = SkinColorConstants.BackColor_OutOfOffice2003()
+                            Me.BackColor = SchemaColors.BackColor_OutOfOffice2003
 
                         Case ColorSchemaEnum.Xpe
-                            Me.BackColor = SkinColorConstants.BackColor_Xpe()
+                            Me.BackColor = SchemaColors.BackColor_Xpe
 
                     End Select
 
