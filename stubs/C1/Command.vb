@@ -1,0 +1,341 @@
+' Stand-in for the ComponentOne C1Command controls (C1.Win.C1Command: C1DockingTab, C1DockingTabPage, C1CommandDock, C1NavBar),
+' built on TabControl, TabPage and Panel.
+Imports System.ComponentModel
+
+Namespace C1.Win.C1Command
+
+    Public Enum VisualStyle
+        Custom
+        Office2007Blue
+        Office2007Silver
+        Office2007Black
+        Office2010Blue
+        Office2010Silver
+        Office2010Black
+        Windows7
+        System
+        Classic
+        [Default]
+        Office2003
+        OfficeXP
+    End Enum
+
+    Public Enum DockingStyle
+        [Default]
+        VS2005
+        VS2008
+        VS2010
+    End Enum
+
+    Public Enum TabAlignEnum
+        TopLeft
+        TopCenter
+        MiddleLeft
+        BottomCenter
+    End Enum
+
+    Public Enum TabSizeModeEnum
+        [Default]
+        Fit
+        FillToEnd
+    End Enum
+
+    Public Enum TabStyleEnum
+        [Default]
+        Classic
+        Office2007
+        Office2010
+        Sloping
+        Rounded
+    End Enum
+
+    Public Class TabPageEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property TabPage As C1DockingTabPage
+        Public Sub New(page As C1DockingTabPage)
+            TabPage = page
+        End Sub
+    End Class
+
+    Public Class TabPageCancelEventArgs
+        Inherits CancelEventArgs
+        Public ReadOnly Property TabPage As C1DockingTabPage
+        Public Sub New(page As C1DockingTabPage)
+            TabPage = page
+        End Sub
+    End Class
+
+    Public Delegate Sub TabPageEventHandler(sender As Object, e As TabPageEventArgs)
+    Public Delegate Sub TabPageCancelEventHandler(sender As Object, e As TabPageCancelEventArgs)
+
+    Public Class SelectedIndexChangingEventArgs
+        Inherits CancelEventArgs
+        Public ReadOnly Property NewIndex As Integer
+        Public ReadOnly Property OldIndex As Integer
+        Public Sub New(oldIndex As Integer, newIndex As Integer)
+            Me.OldIndex = oldIndex
+            Me.NewIndex = newIndex
+        End Sub
+    End Class
+
+    Public Delegate Sub SelectedIndexChangingEventHandler(sender As Object, e As SelectedIndexChangingEventArgs)
+
+    ''' <summary>The pages of a docking tab (the TabPages of its TabControl, typed).</summary>
+    Public Class C1DockingTabPages
+        Implements IEnumerable
+        Private ReadOnly mOwner As C1DockingTab
+        Friend Sub New(owner As C1DockingTab)
+            mOwner = owner
+        End Sub
+        Default Public ReadOnly Property Item(index As Integer) As C1DockingTabPage
+            Get
+                Return DirectCast(mOwner.TabPages(index), C1DockingTabPage)
+            End Get
+        End Property
+        Public ReadOnly Property Count As Integer
+            Get
+                Return mOwner.TabPages.Count
+            End Get
+        End Property
+        Public Sub Add(page As C1DockingTabPage)
+            mOwner.TabPages.Add(page)
+        End Sub
+        Public Sub Insert(index As Integer, page As C1DockingTabPage)
+            mOwner.TabPages.Insert(index, page)
+        End Sub
+        Public Sub Remove(page As C1DockingTabPage)
+            mOwner.TabPages.Remove(page)
+        End Sub
+        Public Sub RemoveAt(index As Integer)
+            mOwner.TabPages.RemoveAt(index)
+        End Sub
+        Public Sub Clear()
+            mOwner.TabPages.Clear()
+        End Sub
+        Public Function Contains(page As C1DockingTabPage) As Boolean
+            Return mOwner.TabPages.Contains(page)
+        End Function
+        Public Function IndexOf(page As C1DockingTabPage) As Integer
+            Return mOwner.TabPages.IndexOf(page)
+        End Function
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mOwner.TabPages.GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>A docking tab: a TabControl whose pages can be closed from a tab's context menu.</summary>
+    Public Class C1DockingTab
+        Inherits TabControl
+        Public Event TabPageClosing As TabPageCancelEventHandler
+        Public Event TabPageClosed As TabPageEventHandler
+        Public Event SelectedIndexChanging As SelectedIndexChangingEventHandler
+        Public ReadOnly Property Pages As C1DockingTabPages
+        Private mLastIndex As Integer = -1
+
+        Public Sub New()
+            Pages = New C1DockingTabPages(Me)
+        End Sub
+
+        Protected Overrides Sub OnSelecting(e As TabControlCancelEventArgs)
+            Dim args As New SelectedIndexChangingEventArgs(SelectedIndex, e.TabPageIndex)
+            RaiseEvent SelectedIndexChanging(Me, args)
+            e.Cancel = args.Cancel
+            MyBase.OnSelecting(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            If e.Button = MouseButtons.Middle AndAlso CanCloseTabs Then
+                For i = 0 To TabCount - 1
+                    If GetTabRect(i).Contains(e.Location) Then CloseTab(TryCast(TabPages(i), C1DockingTabPage))
+                Next
+            End If
+        End Sub
+
+        ''' <summary>Closes a page as the user's close button does: TabPageClosing may cancel it.</summary>
+        Public Sub CloseTab(page As C1DockingTabPage)
+            If page Is Nothing Then Return
+            Dim args As New TabPageCancelEventArgs(page)
+            RaiseEvent TabPageClosing(Me, args)
+            If args.Cancel Then Return
+            TabPages.Remove(page)
+            RaiseEvent TabPageClosed(Me, New TabPageEventArgs(page))
+            If Not KeepClosedPages Then page.Dispose()
+        End Sub
+
+        Public Shadows Property SelectedTab As C1DockingTabPage
+            Get
+                Return TryCast(MyBase.SelectedTab, C1DockingTabPage)
+            End Get
+            Set(value As C1DockingTabPage)
+                MyBase.SelectedTab = value
+            End Set
+        End Property
+
+        Public Shadows Property Alignment As TabAlignment
+            Get
+                Return MyBase.Alignment
+            End Get
+            Set(value As TabAlignment)
+                MyBase.Alignment = value
+            End Set
+        End Property
+
+        Public Property TabsSpacing As Integer
+        Public Property TabAreaSpacing As Integer
+        Public Property TabStyle As TabStyleEnum
+        Public Property TabSizeMode As TabSizeModeEnum
+        Public Property TabAlign As TabAlignEnum
+        Public Property CanMoveTabs As Boolean
+        Public Property CanAutoHide As Boolean
+        Public Property CanCloseTabs As Boolean
+        Public Property KeepClosedPages As Boolean = True
+        Public Property SelectedTabBold As Boolean
+        Public Property ShowCaption As Boolean
+        Public Property ShowSingleTab As Boolean = True
+        Public Property ShowTabList As Boolean
+        Public Property ShowTabs As Boolean = True
+        Public Property AllowResize As Boolean
+        Public Property AllowClose As Boolean
+        Public Property AutoHiding As Boolean
+        Public Property BorderStyle As BorderStyle
+        Public Property VisualStyle As VisualStyle
+        Public Property VisualStyleBase As VisualStyle
+        Public Property Guid As Guid
+        Public Property DockingStyle As DockingStyle
+    End Class
+
+    ''' <summary>A page of a docking tab.</summary>
+    Public Class C1DockingTabPage
+        Inherits TabPage
+        Public Property CaptionText As String
+        Public Property TabBackColor As Color
+        Public Property Image As Image
+        Public Property ToolTipText2 As String
+        Public Shadows Property ToolTipText As String
+            Get
+                Return MyBase.ToolTipText
+            End Get
+            Set(value As String)
+                MyBase.ToolTipText = value
+            End Set
+        End Property
+
+        ''' <summary>Shows or hides the page's tab (a hidden page leaves its tab control and keeps its place).</summary>
+        Private mOwner As TabControl
+        Private mIndex As Integer
+        Public Property TabVisible As Boolean
+            Get
+                Return Parent IsNot Nothing
+            End Get
+            Set(value As Boolean)
+                If value = TabVisible Then Return
+                If value Then
+                    If mOwner IsNot Nothing Then mOwner.TabPages.Insert(Math.Min(mIndex, mOwner.TabPages.Count), Me)
+                Else
+                    mOwner = TryCast(Parent, TabControl)
+                    If mOwner IsNot Nothing Then
+                        mIndex = mOwner.TabPages.IndexOf(Me)
+                        mOwner.TabPages.Remove(Me)
+                    End If
+                End If
+            End Set
+        End Property
+
+        Public Shadows Property Visible As Boolean
+            Get
+                Return TabVisible
+            End Get
+            Set(value As Boolean)
+                TabVisible = value
+            End Set
+        End Property
+
+        Public ReadOnly Property IsVisible As Boolean
+            Get
+                Return TabVisible AndAlso MyBase.Visible
+            End Get
+        End Property
+
+        Public Shadows Sub [Select]()
+            Dim tc = TryCast(Parent, TabControl)
+            If tc IsNot Nothing Then tc.SelectedTab = Me
+        End Sub
+    End Class
+
+    ''' <summary>A docking area at a side of the form: a plain docked panel.</summary>
+    Public Class C1CommandDock
+        Inherits Panel
+        Public Property Id As Integer
+        Public Property AutoDockBottom As Boolean
+        Public Property AutoDockLeft As Boolean
+        Public Property AutoDockRight As Boolean
+        Public Property AutoDockTop As Boolean
+        Public Property DockingStyle As DockingStyle
+    End Class
+
+    ''' <summary>A navigation bar: its panels are stacked, a button for each selects the panel shown.</summary>
+    Public Class C1NavBar
+        Inherits Panel
+        Public Event SelectedPanelChanged As EventHandler
+        Private ReadOnly mButtons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
+        Private mSelected As C1NavBarPanel
+        Public Sub New()
+            Controls.Add(mButtons)
+        End Sub
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            Dim p = TryCast(e.Control, C1NavBarPanel)
+            If p Is Nothing Then Return
+            p.Dock = DockStyle.Fill
+            Dim b As New Button() With {.Text = If(p.Text, p.Name), .Width = Width, .Tag = p}
+            AddHandler b.Click, Sub(s, ev) SelectedPanel = p
+            mButtons.Controls.Add(b)
+            If mSelected Is Nothing Then SelectedPanel = p Else p.Visible = False
+        End Sub
+        Public Property SelectedPanel As C1NavBarPanel
+            Get
+                Return mSelected
+            End Get
+            Set(value As C1NavBarPanel)
+                mSelected = value
+                For Each c In Controls.OfType(Of C1NavBarPanel)()
+                    c.Visible = c Is value
+                Next
+                value?.BringToFront()
+                RaiseEvent SelectedPanelChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+        Public Property AllowCollapse As Boolean
+        Public Property ButtonFont As Font
+        Public Property Collapsed As Boolean
+        Public Property PanelHeaderFont As Font
+        Public Property ShowOptionsMenu As Boolean
+        Public Property ShowVerticalTextOnCollapse As Boolean
+        Public ReadOnly Property UIStrings As New Dictionary(Of String, String)
+        Public Property VisualStyle As VisualStyle
+        Public Property VisualStyleBase As VisualStyle
+    End Class
+
+    Public Class C1NavBarButton
+        Public Property Text As String
+        Public Property Image As Image
+        Public Property Visible As Boolean = True
+    End Class
+
+    Public Class C1NavBarPanel
+        Inherits Panel
+        Public ReadOnly Property Button As New C1NavBarButton()
+        Public Property ID As Integer
+    End Class
+
+    Public Class C1NavBarHorizontalRule
+        Inherits Label
+        Public Sub New()
+            AutoSize = False
+            Height = 2
+            BorderStyle = BorderStyle.Fixed3D
+        End Sub
+    End Class
+
+End Namespace

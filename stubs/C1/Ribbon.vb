@@ -1,0 +1,1117 @@
+' Stand-in for the ComponentOne Ribbon controls (C1.Win.C1Ribbon: C1RibbonForm, C1Ribbon, C1StatusBar and the ribbon items).
+' Built on Windows Forms: the ribbon is a TabControl of tool strips; each ribbon item owns a ToolStripItem whose Click it raises.
+Imports System.Collections.ObjectModel
+Imports System.ComponentModel
+
+Namespace C1.Win.C1Ribbon
+
+    Public Enum VisualStyle
+        Custom
+        Office2007Blue
+        Office2007Silver
+        Office2007Black
+        Office2010Blue
+        Office2010Silver
+        Office2010Black
+        Windows7
+        System
+        Classic
+        [Default]
+        Office2003
+        OfficeXP
+    End Enum
+
+    Public Enum TextImageRelation
+        ImageBeforeText
+        ImageAboveText
+        TextAboveImage
+    End Enum
+
+    Public Enum RibbonComboBoxStyle
+        [Default]
+        DropDownList
+    End Enum
+
+    Public Enum RibbonEventType
+        Click
+        CheckedChanged
+        SelectedIndexChanged
+        TextChanged
+    End Enum
+
+    Public Enum ContextualTabColor
+        None
+        Blue
+        Cyan
+        Green
+        Magenta
+        Orange
+        Red
+        Yellow
+    End Enum
+
+    Public Enum ColoredButton
+        None
+        Blue
+        Green
+        Orange
+        Purple
+        Red
+        Yellow
+        Cyan
+    End Enum
+
+    Public Enum RibbonTabAppearance
+        Normal
+        ContextualTab
+    End Enum
+
+    Public Enum RibbonNumberFormat
+        Number
+        Currency
+        Percent
+    End Enum
+
+    ''' <summary>A named image for the ribbon's tool tips.</summary>
+    Public Class ImageEntry
+        Public Property Name As String
+        Public Property Image As Image
+        Public Sub New(name As String, image As Image)
+            Me.Name = name
+            Me.Image = image
+        End Sub
+    End Class
+
+    Public Class RibbonToolTipSettings
+        Public ReadOnly Property Images As New List(Of ImageEntry)
+    End Class
+
+    Public Class RibbonEventArgs
+        Inherits EventArgs
+        Public ReadOnly Property EventType As RibbonEventType
+        Public ReadOnly Property Item As RibbonItem
+        Public Sub New(eventType As RibbonEventType, item As RibbonItem)
+            Me.EventType = eventType
+            Me.Item = item
+        End Sub
+    End Class
+
+    Public Delegate Sub RibbonEventHandler(sender As Object, e As RibbonEventArgs)
+
+    ''' <summary>Items of a ribbon element; every change is handed to the owner, which lays out its tool strip again.</summary>
+    Public Class RibbonItemCollectionBase
+        Inherits Collection(Of RibbonItem)
+        Private ReadOnly mChanged As Action
+        Friend Owner As RibbonItem
+        Public Sub New(changed As Action)
+            mChanged = changed
+        End Sub
+        Public Shadows Function Add(item As RibbonItem) As Integer
+            MyBase.Add(item)
+            Return Count - 1
+        End Function
+        Public Sub AddRange(items As RibbonItem())
+            For Each it In items
+                MyBase.Add(it)
+            Next
+        End Sub
+        Public Function IndexOf(name As String) As Integer
+            For i = 0 To Count - 1
+                If Me(i).Name = name Then Return i
+            Next
+            Return -1
+        End Function
+        Public Shadows Function Contains(name As String) As Boolean
+            Return IndexOf(name) >= 0
+        End Function
+        Default Public Overloads ReadOnly Property Item(name As String) As RibbonItem
+            Get
+                Dim i = IndexOf(name)
+                Return If(i < 0, Nothing, Me(i))
+            End Get
+        End Property
+        Protected Overrides Sub InsertItem(index As Integer, item As RibbonItem)
+            MyBase.InsertItem(index, item)
+            If item IsNot Nothing AndAlso Owner IsNot Nothing Then item.mParent = Owner
+            mChanged?.Invoke()
+        End Sub
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            mChanged?.Invoke()
+        End Sub
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            mChanged?.Invoke()
+        End Sub
+        Protected Overrides Sub SetItem(index As Integer, item As RibbonItem)
+            MyBase.SetItem(index, item)
+            mChanged?.Invoke()
+        End Sub
+        ''' <summary>Puts the tool strip items of the collection into target.</summary>
+        Friend Sub Fill(target As ToolStripItemCollection)
+            target.Clear()
+            For Each it In Me
+                If it IsNot Nothing AndAlso it.StripItem IsNot Nothing Then target.Add(it.StripItem)
+            Next
+        End Sub
+    End Class
+
+    Public Class RibbonItemCollection
+        Inherits RibbonItemCollectionBase
+        Public Sub New(changed As Action)
+            MyBase.New(changed)
+        End Sub
+    End Class
+
+    ''' <summary>Base of every ribbon element: wraps the ToolStripItem that shows it.</summary>
+    <DesignTimeVisible(False), ToolboxItem(False)>
+    Public Class RibbonItem
+        Inherits Component
+        Friend ReadOnly StripItem As ToolStripItem
+        Friend mParent As RibbonItem
+        Private mToolTip As String = ""
+        Private mSmallImage As Image
+        Private mLargeImage As Image
+        Private mTextImageRelation As TextImageRelation = TextImageRelation.ImageBeforeText
+
+        Public Event Click As EventHandler
+
+        Protected Sub New(item As ToolStripItem)
+            StripItem = item
+            If item IsNot Nothing Then
+                item.Tag = Me
+                ' a split button reports its button part only; the arrow opens the list
+                If TypeOf item Is ToolStripSplitButton Then
+                    AddHandler DirectCast(item, ToolStripSplitButton).ButtonClick, Sub(s, e) OnClick(e)
+                Else
+                    AddHandler item.Click, Sub(s, e) OnClick(e)
+                End If
+            End If
+        End Sub
+
+        Public Sub New()
+            Me.New(New ToolStripButton())
+        End Sub
+
+        Protected Overridable Sub OnClick(e As EventArgs)
+            RaiseEvent Click(Me, e)
+            Dim r = Ribbon
+            If r IsNot Nothing Then r.OnRibbonEvent(New RibbonEventArgs(RibbonEventType.Click, Me))
+        End Sub
+
+        ''' <summary>Raises Click as if the user had clicked the item.</summary>
+        Public Sub PerformClick()
+            OnClick(EventArgs.Empty)
+        End Sub
+
+        Public Property Name As String
+        Public Property Tag As Object
+        Public Property ID As String
+
+        Public Overridable Property Text As String
+            Get
+                Return If(StripItem Is Nothing, "", StripItem.Text)
+            End Get
+            Set(value As String)
+                If StripItem IsNot Nothing Then StripItem.Text = value
+            End Set
+        End Property
+
+        Public Property Enabled As Boolean
+            Get
+                Return StripItem Is Nothing OrElse StripItem.Enabled
+            End Get
+            Set(value As Boolean)
+                If StripItem IsNot Nothing Then StripItem.Enabled = value
+            End Set
+        End Property
+
+        Private mVisible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                If StripItem IsNot Nothing Then StripItem.Visible = value
+            End Set
+        End Property
+
+        Public Property ToolTip As String
+            Get
+                Return mToolTip
+            End Get
+            Set(value As String)
+                mToolTip = value
+                If StripItem IsNot Nothing Then StripItem.ToolTipText = value
+            End Set
+        End Property
+
+        Public Property SmallImage As Image
+            Get
+                Return mSmallImage
+            End Get
+            Set(value As Image)
+                mSmallImage = value
+                ShowImage()
+            End Set
+        End Property
+
+        Public Property LargeImage As Image
+            Get
+                Return mLargeImage
+            End Get
+            Set(value As Image)
+                mLargeImage = value
+                ShowImage()
+            End Set
+        End Property
+
+        Public Property TextImageRelation As TextImageRelation
+            Get
+                Return mTextImageRelation
+            End Get
+            Set(value As TextImageRelation)
+                mTextImageRelation = value
+                If StripItem Is Nothing Then Return
+                Select Case value
+                    Case TextImageRelation.ImageAboveText : StripItem.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
+                    Case TextImageRelation.TextAboveImage : StripItem.TextImageRelation = System.Windows.Forms.TextImageRelation.TextAboveImage
+                    Case Else : StripItem.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageBeforeText
+                End Select
+                ShowImage()
+            End Set
+        End Property
+
+        Private Sub ShowImage()
+            If StripItem Is Nothing Then Return
+            Dim img = If(mTextImageRelation = TextImageRelation.ImageBeforeText, If(mSmallImage, mLargeImage), If(mLargeImage, mSmallImage))
+            StripItem.Image = img
+            StripItem.DisplayStyle = If(img Is Nothing, ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.ImageAndText)
+        End Sub
+
+        ''' <summary>The element that holds this item (group, menu, tool bar...).</summary>
+        Public ReadOnly Property Parent As RibbonItem
+            Get
+                Return mParent
+            End Get
+        End Property
+
+        ''' <summary>The ribbon this item is shown on, if any.</summary>
+        Public Overridable ReadOnly Property Ribbon As C1Ribbon
+            Get
+                Dim p = mParent
+                While p IsNot Nothing
+                    If TypeOf p Is RibbonTab Then Return DirectCast(p, RibbonTab).OwnerRibbon
+                    p = p.mParent
+                End While
+                Return Nothing
+            End Get
+        End Property
+    End Class
+
+    Public Class RibbonButton
+        Inherits RibbonItem
+        Public Sub New()
+            MyBase.New(New ToolStripButton())
+        End Sub
+        Public Sub New(text As String)
+            Me.New()
+            Me.Text = text
+        End Sub
+        Public Sub New(text As String, smallImage As Image)
+            Me.New(text)
+            Me.SmallImage = smallImage
+        End Sub
+        Protected Sub New(item As ToolStripItem)
+            MyBase.New(item)
+        End Sub
+        Public Property Value As Object
+    End Class
+
+    Public Class RibbonToggleButton
+        Inherits RibbonButton
+        Public Event PressedChanged As EventHandler
+        Public Event CheckedChanged As EventHandler
+        Public Sub New()
+            MyBase.New(New ToolStripButton() With {.CheckOnClick = True})
+            AddHandler Button.CheckedChanged, Sub(s, e)
+                                                   RaiseEvent PressedChanged(Me, e)
+                                                   RaiseEvent CheckedChanged(Me, e)
+                                               End Sub
+        End Sub
+        Public Sub New(text As String)
+            Me.New()
+            Me.Text = text
+        End Sub
+        Private ReadOnly Property Button As ToolStripButton
+            Get
+                Return DirectCast(StripItem, ToolStripButton)
+            End Get
+        End Property
+        Public Property CanDepress As Boolean = True
+        Public Property Pressed As Boolean
+            Get
+                Return Button.Checked
+            End Get
+            Set(value As Boolean)
+                Button.Checked = value
+            End Set
+        End Property
+        Public Property Checked As Boolean
+            Get
+                Return Pressed
+            End Get
+            Set(value As Boolean)
+                Pressed = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonCheckBox
+        Inherits RibbonToggleButton
+        Public Sub New()
+            MyBase.New()
+        End Sub
+        Public Sub New(text As String)
+            MyBase.New(text)
+        End Sub
+    End Class
+
+    Public Class RibbonLabel
+        Inherits RibbonItem
+        Public Sub New()
+            MyBase.New(New ToolStripLabel())
+        End Sub
+        Public Sub New(text As String)
+            Me.New()
+            Me.Text = text
+        End Sub
+    End Class
+
+    Public Class RibbonSeparator
+        Inherits RibbonItem
+        Public Sub New()
+            MyBase.New(New ToolStripSeparator())
+        End Sub
+    End Class
+
+    ''' <summary>A ribbon item that drops down its own items.</summary>
+    Public Class RibbonDropDownBase
+        Inherits RibbonItem
+        Public ReadOnly Property Items As RibbonItemCollection
+        Protected Sub New(item As ToolStripDropDownItem)
+            MyBase.New(item)
+            Items = New RibbonItemCollection(Sub() Items.Fill(item.DropDownItems)) With {.Owner = Me}
+        End Sub
+        Public Property WideDropDown As Boolean
+    End Class
+
+    Public Class RibbonMenu
+        Inherits RibbonDropDownBase
+        Public Sub New()
+            MyBase.New(New ToolStripDropDownButton())
+        End Sub
+        Public Sub New(text As String)
+            Me.New()
+            Me.Text = text
+        End Sub
+        Protected Sub New(item As ToolStripDropDownItem)
+            MyBase.New(item)
+        End Sub
+    End Class
+
+    Public Class RibbonSplitButton
+        Inherits RibbonMenu
+        Public Sub New()
+            MyBase.New(New ToolStripSplitButton())
+        End Sub
+        Public Property Value As Object
+    End Class
+
+    Public Class RibbonApplicationMenu
+        Inherits RibbonMenu
+        Public Property Win7Look As Boolean
+        Public Property UseOffice2007Style As Boolean
+        Public Property ColoredButton As ColoredButton
+        Public Property VisibleInOffice2010 As Boolean = True
+        Public Property WideRightPane As Boolean
+        Public ReadOnly Property RightPaneItems As New RibbonItemCollection(Nothing)
+        Public ReadOnly Property BottomPaneItems As New RibbonItemCollection(Nothing)
+    End Class
+
+    ''' <summary>A ribbon item that shows several items side by side (tool bar, toggle group, quick access bar).</summary>
+    Public Class RibbonItemContainer
+        Inherits RibbonItem
+        Friend ReadOnly Strip As ToolStrip
+        Public ReadOnly Property Items As RibbonItemCollection
+        Public Sub New()
+            Me.New(New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden, .AutoSize = True, .Dock = DockStyle.None, .BackColor = Color.Transparent})
+        End Sub
+        Private Sub New(strip As ToolStrip)
+            MyBase.New(New ToolStripControlHost(strip))
+            Me.Strip = strip
+            Items = New RibbonItemCollection(Sub()
+                                                 Items.Fill(strip.Items)
+                                                 StripItem.Size = strip.PreferredSize
+                                             End Sub) With {.Owner = Me}
+        End Sub
+    End Class
+
+    Public Class RibbonToolBar
+        Inherits RibbonItemContainer
+    End Class
+
+    Public Class RibbonToggleGroup
+        Inherits RibbonItemContainer
+    End Class
+
+    Public Class RibbonQat
+        Inherits RibbonItemContainer
+    End Class
+
+    Public Class RibbonConfigToolBar
+        Inherits RibbonItemContainer
+    End Class
+
+    Public Class RibbonComboBox
+        Inherits RibbonItem
+        Public Event SelectedIndexChanged As EventHandler
+        Public Event ChangeCommitted As EventHandler
+        Public Event TextChanged As EventHandler
+        Public ReadOnly Property Items As RibbonItemCollection
+        Private mStyle As RibbonComboBoxStyle
+        Public Sub New()
+            MyBase.New(New ToolStripComboBox())
+            Items = New RibbonItemCollection(AddressOf FillList) With {.Owner = Me}
+            AddHandler Combo.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, e)
+            AddHandler Combo.ComboBox.SelectionChangeCommitted, Sub(s, e) RaiseEvent ChangeCommitted(Me, e)
+            AddHandler Combo.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
+        End Sub
+        Friend ReadOnly Property Combo As ToolStripComboBox
+            Get
+                Return DirectCast(StripItem, ToolStripComboBox)
+            End Get
+        End Property
+        Private Sub FillList()
+            Combo.Items.Clear()
+            For Each it In Items
+                Combo.Items.Add(it)
+            Next
+        End Sub
+        Public Property ComboBoxStyle As RibbonComboBoxStyle
+            Get
+                Return mStyle
+            End Get
+            Set(value As RibbonComboBoxStyle)
+                mStyle = value
+                Combo.DropDownStyle = If(value = RibbonComboBoxStyle.DropDownList, System.Windows.Forms.ComboBoxStyle.DropDownList, System.Windows.Forms.ComboBoxStyle.DropDown)
+            End Set
+        End Property
+        Public Property SelectedIndex As Integer
+            Get
+                Return Combo.SelectedIndex
+            End Get
+            Set(value As Integer)
+                Combo.SelectedIndex = value
+            End Set
+        End Property
+        Public Property SelectedItem As RibbonItem
+            Get
+                Return TryCast(Combo.SelectedItem, RibbonItem)
+            End Get
+            Set(value As RibbonItem)
+                Combo.SelectedItem = value
+            End Set
+        End Property
+        Public Overrides Property Text As String
+            Get
+                Return Combo.Text
+            End Get
+            Set(value As String)
+                Combo.Text = value
+            End Set
+        End Property
+        Public Property [ReadOnly] As Boolean
+        Public Property TextAreaWidth As Integer
+            Get
+                Return Combo.Width
+            End Get
+            Set(value As Integer)
+                Combo.Width = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonFontComboBox
+        Inherits RibbonComboBox
+        Public Sub New()
+            For Each f In FontFamily.Families
+                Items.Add(New RibbonButton(f.Name))
+            Next
+        End Sub
+    End Class
+
+    Public Class RibbonGalleryItem
+        Inherits RibbonButton
+    End Class
+
+    Public Class RibbonGallery
+        Inherits RibbonMenu
+    End Class
+
+    ''' <summary>Holds one item inside a list (combo box or pane).</summary>
+    Public Class RibbonListItem
+        Inherits RibbonItem
+        Public ReadOnly Property Items As RibbonItemCollection
+        Public Sub New()
+            MyBase.New(New ToolStripLabel())
+            Items = New RibbonItemCollection(Sub() Text = String.Join(" ", Items.Select(Function(i) i.Text))) With {.Owner = Me}
+        End Sub
+        Public Sub New(ParamArray items As RibbonItem())
+            Me.New()
+            Me.Items.AddRange(items)
+        End Sub
+        Public Property AllowSelection As Boolean = True
+        Public Overrides Function ToString() As String
+            Return Text
+        End Function
+    End Class
+
+    Public Class RibbonTextBox
+        Inherits RibbonItem
+        Public Event TextChanged As EventHandler
+        Public Event ChangeCommitted As EventHandler
+        Public Event KeyDown As KeyEventHandler
+        Public Sub New()
+            MyBase.New(New ToolStripTextBox())
+            AddHandler StripItem.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
+            AddHandler DirectCast(StripItem, ToolStripTextBox).KeyDown, Sub(s, e)
+                                                                            RaiseEvent KeyDown(Me, e)
+                                                                            If e.KeyCode = Keys.Enter Then RaiseEvent ChangeCommitted(Me, e)
+                                                                        End Sub
+        End Sub
+        Public Property TextBoxWidth As Integer
+            Get
+                Return StripItem.Width
+            End Get
+            Set(value As Integer)
+                StripItem.Width = value
+            End Set
+        End Property
+        Public Property TextAreaWidth As Integer
+            Get
+                Return TextBoxWidth
+            End Get
+            Set(value As Integer)
+                TextBoxWidth = value
+            End Set
+        End Property
+        Public Property [ReadOnly] As Boolean
+            Get
+                Return DirectCast(StripItem, ToolStripTextBox).ReadOnly
+            End Get
+            Set(value As Boolean)
+                DirectCast(StripItem, ToolStripTextBox).ReadOnly = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A ribbon item that hosts a Windows Forms control.</summary>
+    Public Class RibbonControlHostItem(Of T As {Control, New})
+        Inherits RibbonItem
+        Public Event ValueChanged As EventHandler
+        Protected ReadOnly Editor As T
+        Public Sub New()
+            Me.New(New T())
+        End Sub
+        Private Sub New(c As T)
+            MyBase.New(New ToolStripControlHost(c))
+            Editor = c
+        End Sub
+        Protected Sub OnValueChanged(e As EventArgs)
+            RaiseEvent ValueChanged(Me, e)
+        End Sub
+        Public Property TextBoxWidth As Integer
+            Get
+                Return Editor.Width
+            End Get
+            Set(value As Integer)
+                Editor.Width = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonNumericBox
+        Inherits RibbonControlHostItem(Of NumericUpDown)
+        Public Sub New()
+            AddHandler Editor.ValueChanged, Sub(s, e) OnValueChanged(e)
+        End Sub
+        Public Property Value As Decimal
+            Get
+                Return Editor.Value
+            End Get
+            Set(value As Decimal)
+                Editor.Value = Math.Max(Editor.Minimum, Math.Min(Editor.Maximum, value))
+            End Set
+        End Property
+        Public Property Minimum As Decimal
+            Get
+                Return Editor.Minimum
+            End Get
+            Set(value As Decimal)
+                Editor.Minimum = value
+            End Set
+        End Property
+        Public Property Maximum As Decimal
+            Get
+                Return Editor.Maximum
+            End Get
+            Set(value As Decimal)
+                Editor.Maximum = value
+            End Set
+        End Property
+        Public Property DecimalPlaces As Integer
+            Get
+                Return Editor.DecimalPlaces
+            End Get
+            Set(value As Integer)
+                Editor.DecimalPlaces = value
+            End Set
+        End Property
+        Public Property Increment As Decimal
+            Get
+                Return Editor.Increment
+            End Get
+            Set(value As Decimal)
+                Editor.Increment = value
+            End Set
+        End Property
+        Public Property Format As RibbonNumberFormat
+        Public Property TextAlign As HorizontalAlignment
+            Get
+                Return Editor.TextAlign
+            End Get
+            Set(value As HorizontalAlignment)
+                Editor.TextAlign = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonDatePicker
+        Inherits RibbonControlHostItem(Of DateTimePicker)
+        Public Sub New()
+            AddHandler Editor.ValueChanged, Sub(s, e) OnValueChanged(e)
+        End Sub
+        Public Overridable Property Value As Date
+            Get
+                Return Editor.Value
+            End Get
+            Set(value As Date)
+                Editor.Value = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonTimePicker
+        Inherits RibbonDatePicker
+        Public Sub New()
+            Editor.Format = DateTimePickerFormat.Time
+            Editor.ShowUpDown = True
+        End Sub
+    End Class
+
+    Public Class RibbonTrackBar
+        Inherits RibbonControlHostItem(Of TrackBar)
+        Public Sub New()
+            AddHandler Editor.ValueChanged, Sub(s, e) OnValueChanged(e)
+        End Sub
+        Public Property Value As Integer
+            Get
+                Return Editor.Value
+            End Get
+            Set(value As Integer)
+                Editor.Value = value
+            End Set
+        End Property
+        Public Property Minimum As Integer
+            Get
+                Return Editor.Minimum
+            End Get
+            Set(value As Integer)
+                Editor.Minimum = value
+            End Set
+        End Property
+        Public Property Maximum As Integer
+            Get
+                Return Editor.Maximum
+            End Get
+            Set(value As Integer)
+                Editor.Maximum = value
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonProgressBar
+        Inherits RibbonItem
+        Public Sub New()
+            MyBase.New(New ToolStripProgressBar())
+        End Sub
+        Private ReadOnly Property Bar As ToolStripProgressBar
+            Get
+                Return DirectCast(StripItem, ToolStripProgressBar)
+            End Get
+        End Property
+        Public Property Value As Integer
+            Get
+                Return Bar.Value
+            End Get
+            Set(value As Integer)
+                Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, value))
+            End Set
+        End Property
+        Public Property Minimum As Integer
+            Get
+                Return Bar.Minimum
+            End Get
+            Set(value As Integer)
+                Bar.Minimum = value
+            End Set
+        End Property
+        Public Property Maximum As Integer
+            Get
+                Return Bar.Maximum
+            End Get
+            Set(value As Integer)
+                Bar.Maximum = value
+            End Set
+        End Property
+        Public Property Width As Integer
+            Get
+                Return Bar.Width
+            End Get
+            Set(value As Integer)
+                Bar.Width = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A button that picks a color through the ColorDialog.</summary>
+    Public Class RibbonColorPicker
+        Inherits RibbonSplitButton
+        Public Event SelectedColorChanged As EventHandler
+        Private mColor As Color = Color.Empty
+        Protected Overrides Sub OnClick(e As EventArgs)
+            Using dlg As New ColorDialog() With {.Color = mColor}
+                If dlg.ShowDialog() = DialogResult.OK Then SelectedColor = dlg.Color
+            End Using
+            MyBase.OnClick(e)
+        End Sub
+        Public Property SelectedColor As Color
+            Get
+                Return mColor
+            End Get
+            Set(value As Color)
+                mColor = value
+                StripItem.BackColor = If(value.IsEmpty, SystemColors.Control, value)
+                RaiseEvent SelectedColorChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+        Public Property Color As Color
+            Get
+                Return SelectedColor
+            End Get
+            Set(value As Color)
+                SelectedColor = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A group of items on a tab: a tool strip with the group's caption beneath.</summary>
+    Public Class RibbonGroup
+        Inherits RibbonItem
+        Friend ReadOnly Panel As New Panel() With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Padding = New Padding(2)}
+        Friend ReadOnly Strip As New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.Top, .AutoSize = True, .CanOverflow = False}
+        Private ReadOnly Caption As New Label() With {.Dock = DockStyle.Bottom, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 16}
+        Public ReadOnly Property Items As RibbonItemCollection
+        Public Event DialogLauncherClick As EventHandler
+        Public Sub New()
+            MyBase.New(DirectCast(Nothing, ToolStripItem))
+            Items = New RibbonItemCollection(Sub() Items.Fill(Strip.Items)) With {.Owner = Me}
+            Panel.Controls.Add(Strip)
+            Panel.Controls.Add(Caption)
+            AddHandler Caption.DoubleClick, Sub(s, e) RaiseEvent DialogLauncherClick(Me, e)
+        End Sub
+        Private mText As String = ""
+        Public Overrides Property Text As String
+            Get
+                Return mText
+            End Get
+            Set(value As String)
+                mText = value
+                Caption.Text = value
+            End Set
+        End Property
+        Public Property HasLauncherButton As Boolean
+    End Class
+
+    Public Class RibbonGroupCollection
+        Inherits Collection(Of RibbonGroup)
+        Private ReadOnly mOwner As RibbonTab
+        Friend Sub New(owner As RibbonTab)
+            mOwner = owner
+        End Sub
+        Public Shadows Function Add(group As RibbonGroup) As Integer
+            MyBase.Add(group)
+            Return Count - 1
+        End Function
+        Protected Overrides Sub InsertItem(index As Integer, item As RibbonGroup)
+            MyBase.InsertItem(index, item)
+            item.mParent = mOwner
+            mOwner.LayoutGroups()
+        End Sub
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            mOwner.LayoutGroups()
+        End Sub
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            mOwner.LayoutGroups()
+        End Sub
+    End Class
+
+    ''' <summary>A ribbon tab: one TabPage holding its groups from left to right.</summary>
+    Public Class RibbonTab
+        Inherits RibbonItem
+        Friend ReadOnly Page As New TabPage()
+        Private ReadOnly Flow As New FlowLayoutPanel() With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True}
+        Friend OwnerRibbon As C1Ribbon
+        Public ReadOnly Property Groups As RibbonGroupCollection
+        Public Sub New()
+            MyBase.New(DirectCast(Nothing, ToolStripItem))
+            Groups = New RibbonGroupCollection(Me)
+            Page.Controls.Add(Flow)
+            Page.Tag = Me
+        End Sub
+        Friend Sub LayoutGroups()
+            Flow.Controls.Clear()
+            For Each g In Groups
+                Flow.Controls.Add(g.Panel)
+            Next
+        End Sub
+        Public Overrides Property Text As String
+            Get
+                Return Page.Text
+            End Get
+            Set(value As String)
+                Page.Text = value
+            End Set
+        End Property
+        Private mVisible As Boolean = True
+        Public Shadows Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                OwnerRibbon?.LayoutTabs()
+            End Set
+        End Property
+        Public Property Selected As Boolean
+            Get
+                Return OwnerRibbon IsNot Nothing AndAlso OwnerRibbon.SelectedTab Is Me
+            End Get
+            Set(value As Boolean)
+                If value AndAlso OwnerRibbon IsNot Nothing Then OwnerRibbon.SelectedTab = Me
+            End Set
+        End Property
+        Public Overrides ReadOnly Property Ribbon As C1Ribbon
+            Get
+                Return OwnerRibbon
+            End Get
+        End Property
+    End Class
+
+    Public Class RibbonTabCollection
+        Inherits Collection(Of RibbonTab)
+        Private ReadOnly mOwner As C1Ribbon
+        Friend Sub New(owner As C1Ribbon)
+            mOwner = owner
+        End Sub
+        Public Shadows Function Add(tab As RibbonTab) As Integer
+            MyBase.Add(tab)
+            Return Count - 1
+        End Function
+        Protected Overrides Sub InsertItem(index As Integer, item As RibbonTab)
+            MyBase.InsertItem(index, item)
+            If mOwner IsNot Nothing Then item.OwnerRibbon = mOwner
+            mOwner?.LayoutTabs()
+        End Sub
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            mOwner?.LayoutTabs()
+        End Sub
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            mOwner?.LayoutTabs()
+        End Sub
+    End Class
+
+    ''' <summary>Tabs shown only in a context (for instance while a table is selected).</summary>
+    Public Class RibbonContextualTabGroup
+        Inherits RibbonItem
+        Public ReadOnly Property Tabs As New RibbonTabCollection(Nothing)
+        Public Sub New()
+            MyBase.New(DirectCast(Nothing, ToolStripItem))
+        End Sub
+        Public Property Color As ContextualTabColor
+        Private mText As String = ""
+        Public Overrides Property Text As String
+            Get
+                Return mText
+            End Get
+            Set(value As String)
+                mText = value
+            End Set
+        End Property
+        Friend OwnerRibbon As C1Ribbon
+        Private mVisible As Boolean = True
+        Public Shadows Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                For Each t In Tabs
+                    t.Visible = value
+                Next
+            End Set
+        End Property
+    End Class
+
+    Public Class RibbonContextualTabGroupCollection
+        Inherits Collection(Of RibbonContextualTabGroup)
+        Private ReadOnly mOwner As C1Ribbon
+        Friend Sub New(owner As C1Ribbon)
+            mOwner = owner
+        End Sub
+        Protected Overrides Sub InsertItem(index As Integer, item As RibbonContextualTabGroup)
+            MyBase.InsertItem(index, item)
+            item.OwnerRibbon = mOwner
+        End Sub
+    End Class
+
+    ''' <summary>The ribbon: docked at the top of its form, a TabControl with one page a visible tab.</summary>
+    Public Class C1Ribbon
+        Inherits Control
+        Implements ISupportInitialize
+        Private ReadOnly mTabControl As New TabControl() With {.Dock = DockStyle.Fill}
+        Public ReadOnly Property Tabs As RibbonTabCollection
+        Public ReadOnly Property ContextualTabGroups As RibbonContextualTabGroupCollection
+        Public ReadOnly Property ToolTipSettings As New RibbonToolTipSettings()
+        Public Event RibbonEvent As RibbonEventHandler
+        Public Event SelectedTabChanged As EventHandler
+        Public Event MinimizedChanged As EventHandler
+
+        Public Sub New()
+            Tabs = New RibbonTabCollection(Me)
+            ContextualTabGroups = New RibbonContextualTabGroupCollection(Me)
+            Dock = DockStyle.Top
+            Height = 120
+            Controls.Add(mTabControl)
+            AddHandler mTabControl.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedTabChanged(Me, e)
+        End Sub
+
+        Friend Sub OnRibbonEvent(e As RibbonEventArgs)
+            RaiseEvent RibbonEvent(Me, e)
+        End Sub
+
+        Friend Sub LayoutTabs()
+            Dim sel = SelectedTab
+            mTabControl.TabPages.Clear()
+            For Each t In Tabs
+                If t.Visible Then mTabControl.TabPages.Add(t.Page)
+            Next
+            If sel IsNot Nothing AndAlso sel.Visible Then SelectedTab = sel
+        End Sub
+
+        Public Property SelectedTab As RibbonTab
+            Get
+                Return TryCast(mTabControl.SelectedTab?.Tag, RibbonTab)
+            End Get
+            Set(value As RibbonTab)
+                If value IsNot Nothing AndAlso mTabControl.TabPages.Contains(value.Page) Then mTabControl.SelectedTab = value.Page
+            End Set
+        End Property
+
+        Public Property SelectedTabIndex As Integer
+            Get
+                Return Tabs.IndexOf(SelectedTab)
+            End Get
+            Set(value As Integer)
+                SelectedTab = Tabs(value)
+            End Set
+        End Property
+
+        Private mMinimized As Boolean
+        Public Property Minimized As Boolean
+            Get
+                Return mMinimized
+            End Get
+            Set(value As Boolean)
+                mMinimized = value
+                Height = If(value, mTabControl.ItemSize.Height + 6, 120)
+                RaiseEvent MinimizedChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property ApplicationMenuHolder As RibbonApplicationMenu
+        Public Property ConfigToolBarHolder As RibbonConfigToolBar
+        Public Property QatHolder As RibbonQat
+        Public Property VisualStyle As VisualStyle
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+
+    ''' <summary>The status bar: a StatusStrip with the left pane items, a spring, then the right pane items.</summary>
+    Public Class C1StatusBar
+        Inherits StatusStrip
+        Implements ISupportInitialize
+        Public ReadOnly Property LeftPaneItems As RibbonItemCollection
+        Public ReadOnly Property RightPaneItems As RibbonItemCollection
+        Private ReadOnly mSpring As New ToolStripStatusLabel() With {.Spring = True}
+        Public Sub New()
+            LeftPaneItems = New RibbonItemCollection(AddressOf LayoutPanes)
+            RightPaneItems = New RibbonItemCollection(AddressOf LayoutPanes)
+        End Sub
+        Private Sub LayoutPanes()
+            SuspendLayout()
+            Items.Clear()
+            For Each it In LeftPaneItems
+                If it?.StripItem IsNot Nothing Then Items.Add(it.StripItem)
+            Next
+            Items.Add(mSpring)
+            For Each it In RightPaneItems
+                If it?.StripItem IsNot Nothing Then Items.Add(it.StripItem)
+            Next
+            ResumeLayout()
+        End Sub
+        Public Property VisualStyle As VisualStyle
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+
+    ''' <summary>The form of the ribbon: a plain Form with the visual style the program sets.</summary>
+    Public Class C1RibbonForm
+        Inherits Form
+        Public Property VisualStyleHolder As VisualStyle
+        Public Property VisualStyle As VisualStyle
+    End Class
+
+End Namespace
