@@ -226,7 +226,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End If
             Try
                 mDatabase = CubeStore.Load(mFileName)
-            Catch ex As Exception When TypeOf ex Is Xml.XmlException OrElse TypeOf ex Is IO.IOException OrElse TypeOf ex Is FormatException
+            Catch ex As Exception When TypeOf ex Is Xml.XmlException OrElse TypeOf ex Is IO.IOException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is ArgumentException
                 mState = ConnectionState.Broken
                 Throw New AdomdConnectionException("The cube file '" & mFileName & "' can't be read: " & ex.Message, ex)
             End Try

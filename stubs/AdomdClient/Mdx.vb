@@ -1,6 +1,7 @@
 ' Stand-in for Analysis Services' MDX engine: a small parser and evaluator of the queries the program
 ' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
-' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES and CELL PROPERTIES (read, not used), sets in braces,
+' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties),
+' CELL PROPERTIES (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
 ' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember, ranges (a:b), CrossJoin
 ' or *, Generate, Filter (comparisons, IS, AND/OR/NOT, + - * /, .Name/.Caption/.UniqueName) and the
