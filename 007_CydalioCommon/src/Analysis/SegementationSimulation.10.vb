@@ -23,7 +23,7 @@ Namespace Analysis
 
 			' With no E segment nothing is built, and an empty string is returned without the
 			' subcube step.
-			If SegmentCountE() > 0 Then
+			If SegmentNumber_E > 0 Then
 
 				'Select
 				strMdxQuery = strMdxQuery & "SELECT|"
@@ -37,8 +37,8 @@ Namespace Analysis
 
 				' Segment values are whole percentages turned into fractions, so a total of 80
 				' becomes 0.80 at two decimals, and finer shares are rounded to the hundredth.
-				strPercentageSum = FormatNumber((ValueA() + ValueB() + ValueC() + ValueD() + ValueE()) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-				strPercentagePrevious = FormatNumber((ValueA() + ValueB() + ValueC() + ValueD()) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+				strPercentageSum = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+				strPercentagePrevious = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
 				strMDXSet = ""
 
@@ -120,7 +120,7 @@ Namespace Analysis
 
 			' The subcube step runs only on a query that was actually built.
 			If Not String.IsNullOrEmpty(strMdxQuery) Then
-				strMdxQuery = strSUBCubeClause(strMdxQuery)
+				strMdxQuery = RemoveMdxDelimiters(strMdxQuery)
 			End If
 
 			Return strMdxQuery
@@ -145,7 +145,7 @@ Namespace Analysis
 			strMDXExcept = ""
 
 			' With no F segment nothing is built, and an empty string is returned.
-			If SegmentCountF() > 0 Then
+			If SegmentNumber_F > 0 Then
 
 				'Select
 				strMdxQuery = strMdxQuery & "SELECT|"
@@ -163,8 +163,8 @@ Namespace Analysis
 
 				' Same as segment E shifted by one: the cumulative total adds F and the previous
 				' total runs through E.
-				strPercentageSum = FormatNumber((ValueA() + ValueB() + ValueC() + ValueD() + ValueE() + ValueF()) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-				strPercentagePrevious = FormatNumber((ValueA() + ValueB() + ValueC() + ValueD() + ValueE()) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+				strPercentageSum = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+				strPercentagePrevious = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
 				strMDXSet = ""
 
@@ -235,7 +235,7 @@ Namespace Analysis
 			End If
 
 			If Not String.IsNullOrEmpty(strMdxQuery) Then
-				strMdxQuery = strSUBCubeClause(strMdxQuery)
+				strMdxQuery = RemoveMdxDelimiters(strMdxQuery)
 			End If
 
 			Return strMdxQuery

@@ -15,7 +15,7 @@ Partial Public Class SegementationSimulation
 
         ' When G has no positive contribution the method returns an empty string and FormatMdx is
         ' not called.
-        If Me.GContribution > 0 Then
+        If SegmentContribution_G > 0 Then
             FinalMDX &= "SELECT|"
             FinalMDX &= MyColumnClause & "|"
             FinalMDX &= ",|"
@@ -25,8 +25,8 @@ Partial Public Class SegementationSimulation
             ChildMembers = "TopCount(FILTER({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},NOT IsEmpty(MEASURE_|)),MAX_|_MEMBERS,MEASURE_|)"
             ' Cumulative share through segment G as a fraction: sums A to G totalling 85 give
             ' "0.85". MyRatio below stops at F, so 70 gives "0.70".
-            myPercentSum = FormatNumber((Me.AContributionSum + Me.BContributionSum + Me.CContributionSum + Me.DContributionSum + Me.EContributionSum + Me.FContributionSum + Me.GContributionSum) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyRatio = FormatNumber((Me.AContributionSum + Me.BContributionSum + Me.CContributionSum + Me.DContributionSum + Me.EContributionSum + Me.FContributionSum) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+            myPercentSum = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyRatio = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
             'Get child segements
             ChildAliasing = ""
@@ -105,7 +105,7 @@ Partial Public Class SegementationSimulation
         End If
 
         If Not String.IsNullOrEmpty(FinalMDX) Then
-            FinalMDX = Me.FormatMdx(FinalMDX)
+            FinalMDX = RemoveMdxDelimiters(FinalMDX)
         End If
 
         Return FinalMDX
@@ -122,7 +122,7 @@ Partial Public Class SegementationSimulation
 
         ' When H has no positive contribution the method returns an empty string and FormatMdx is
         ' not called.
-        If Me.HContribution > 0 Then
+        If SegmentContribution_H > 0 Then
             FinalMDX &= "SELECT|"
             FinalMDX &= MyColumnClause & "|"
             FinalMDX &= ",|"
@@ -132,8 +132,8 @@ Partial Public Class SegementationSimulation
             ChildMembers = "TopCount(FILTER({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},NOT IsEmpty(MEASURE_|)),MAX_|_MEMBERS,MEASURE_|)"
             ' Same as segment G shifted by one: the share runs through H and MyRatio ends at G.
             ' For example, A to G at 85 and H at 10 give 0.95 and 0.85.
-            myPercentSum = FormatNumber((Me.AContributionSum + Me.BContributionSum + Me.CContributionSum + Me.DContributionSum + Me.EContributionSum + Me.FContributionSum + Me.GContributionSum + Me.HContributionSum) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyRatio = FormatNumber((Me.AContributionSum + Me.BContributionSum + Me.CContributionSum + Me.DContributionSum + Me.EContributionSum + Me.FContributionSum + Me.GContributionSum) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+            myPercentSum = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyRatio = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
             'Get child segements
             ChildAliasing = ""
@@ -203,7 +203,7 @@ Partial Public Class SegementationSimulation
         End If
 
         If Not String.IsNullOrEmpty(FinalMDX) Then
-            FinalMDX = Me.FormatMdx(FinalMDX)
+            FinalMDX = RemoveMdxDelimiters(FinalMDX)
         End If
 
         Return FinalMDX

@@ -7,7 +7,7 @@ Namespace Analysis
         ''' <summary>
         ''' Builds the query for the ninth segment. It selects members ranked by the measure whose
         ''' position lies between the cumulative share of segments A to H and that of A to I.
-        ''' Returns an empty string when SegementICount is zero or less.
+        ''' Returns an empty string when SegmentNumber_I is zero or less.
         ''' </summary>
         Public Function GetMdxSegement_I_Expected(ByRef MyColumnClause As String, ByRef MyWhereClause As String, ByRef MyDrilldownMember As String, ByRef MyDrilldownLevel As String, ByRef MyMeasure As String, ByRef MyCubeName As String, Optional ByVal MyMaxMembers As Integer = 500) As String
 
@@ -23,7 +23,7 @@ Namespace Analysis
             MyMdxSegementI_With = ""
             MyMdxSegementI_Except = ""
 
-            If Me.SegementICount > 0 Then
+            If SegmentNumber_I > 0 Then
 
                 ' Each piece ends with "|" as the separator handed to FormatMdxSegement.
                 MyMdxSegementI &= "SELECT|"
@@ -39,8 +39,8 @@ Namespace Analysis
                 ' not of all descendants.
                 MyMdxSegementI_Measures = "TopCount(FILTER({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},NOT IsEmpty(MEASURE_|)),MAX_|_MEMBERS,MEASURE_|)"
 
-                MyPercentTotalString = FormatNumber((Me.PercentA + Me.PercentB + Me.PercentC + Me.PercentD + Me.PercentE + Me.PercentF + Me.PercentG + Me.PercentH + Me.PercentI) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                MyPercentTotalAgoString = FormatNumber((Me.PercentA + Me.PercentB + Me.PercentC + Me.PercentD + Me.PercentE + Me.PercentF + Me.PercentG + Me.PercentH) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercentTotalString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C + Me.SegmentContribution_D + Me.SegmentContribution_E + Me.SegmentContribution_F + Me.SegmentContribution_G + Me.SegmentContribution_H + Me.SegmentContribution_I) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercentTotalAgoString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C + Me.SegmentContribution_D + Me.SegmentContribution_E + Me.SegmentContribution_F + Me.SegmentContribution_G + Me.SegmentContribution_H) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
                 MyMdxSegementI_WithMeasures = ""
 
@@ -122,7 +122,7 @@ Namespace Analysis
 
             ' An unused segment skips formatting and returns the empty string unchanged.
             If Not String.IsNullOrEmpty(MyMdxSegementI) Then
-                MyMdxSegementI = Me.FormatMdxSegement(MyMdxSegementI)
+                MyMdxSegementI = RemoveMdxDelimiters(MyMdxSegementI)
             End If
 
             Return MyMdxSegementI
@@ -143,7 +143,7 @@ Namespace Analysis
             MyMdxSegementJ_With = ""
             MyMdxSegementJ_Except = ""
 
-            If Me.SegementJCount > 0 Then
+            If SegmentNumber_J > 0 Then
 
                 MyMdxSegementJ &= "SELECT|"
                 MyMdxSegementJ = MyMdxSegementJ & MyColumnClause & "|"
@@ -155,8 +155,8 @@ Namespace Analysis
 
                 ' Same two-decimal scaling as for the ninth segment, with PercentJ added to the
                 ' upper bound.
-                MyPercentTotalString = FormatNumber((Me.PercentA + Me.PercentB + Me.PercentC + Me.PercentD + Me.PercentE + Me.PercentF + Me.PercentG + Me.PercentH + Me.PercentI + Me.PercentJ) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                MyPercentTotalAgoString = FormatNumber((Me.PercentA + Me.PercentB + Me.PercentC + Me.PercentD + Me.PercentE + Me.PercentF + Me.PercentG + Me.PercentH + Me.PercentI) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercentTotalString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C + Me.SegmentContribution_D + Me.SegmentContribution_E + Me.SegmentContribution_F + Me.SegmentContribution_G + Me.SegmentContribution_H + Me.SegmentContribution_I + Me.SegmentContribution_J) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercentTotalAgoString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C + Me.SegmentContribution_D + Me.SegmentContribution_E + Me.SegmentContribution_F + Me.SegmentContribution_G + Me.SegmentContribution_H + Me.SegmentContribution_I) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
                 MyMdxSegementJ_WithMeasures = ""
 
@@ -221,7 +221,7 @@ Namespace Analysis
             End If
 
             If Not String.IsNullOrEmpty(MyMdxSegementJ) Then
-                MyMdxSegementJ = Me.FormatMdxSegement(MyMdxSegementJ)
+                MyMdxSegementJ = RemoveMdxDelimiters(MyMdxSegementJ)
             End If
 
             Return MyMdxSegementJ

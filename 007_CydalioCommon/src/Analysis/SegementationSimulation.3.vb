@@ -89,13 +89,13 @@ Partial Public Class SegementationSimulation
 
         ' Segment A is the head band, so it needs only one TopPercent and no Except. A zero count
         ' leaves out both its calculated member and its row.
-        blnFound = CountSegmentA() > 0
+        blnFound = SegmentNumber_A > 0
         If blnFound Then
             ' TopCount first keeps the MyMaxMembers largest descendants by the measure, and
             ' TopPercent then works on that capped set. Every percentage here is therefore a share
             ' of the top N members' total, not of the whole level.
             SegmentQueryA = "TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|, MEASURE_|)"
-            PercentA = SegmentAPercentageText()
+            PercentA = FormatedPercentageA()
             MemberA = ""
             ' The percentage is written into the MDX text, which needs a dot as decimal mark
             ' whatever the current culture. The "%" is dropped because TopPercent takes a bare
@@ -138,7 +138,7 @@ Partial Public Class SegementationSimulation
         ' The band is the Except of two TopPercent sets over the same capped ranking: the members
         ' reached by the cumulative share through this segment, minus those already reached
         ' through the previous one.
-        blnFound = CountSegmentB() > 0
+        blnFound = SegmentNumber_B > 0
         If blnFound Then
             ' This template uses PERCENT_|_SUM and PERCENT_|_PREVIOUS rather than segment A's
             ' PERCENT_|. PERCENT_| is a prefix of both, so a plain PERCENT_| replacement must
@@ -147,10 +147,10 @@ Partial Public Class SegementationSimulation
             ' Cumulative share through B: the 0..1 fractions are added, scaled to percent and
             ' rounded to two decimals. Example: A 0.2 and B 0.155 give "35.50%". TriState.True
             ' adds a leading zero to values under 1.
-            PercentSumB = FormatNumber((SegmentAPercentage() + SegmentBPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumB = FormatNumber((PercentageA + PercentageB) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             ' The lower bound reuses segment A's own text, the same value segment A used as its
             ' TopPercent bound, so B's band starts exactly where A's ends.
-            PercentPreviousB = SegmentAPercentageText()
+            PercentPreviousB = FormatedPercentageA()
             MemberB = ""
             PercentPreviousB = Replace(PercentPreviousB, ",", ".")
             PercentPreviousB = Replace(PercentPreviousB, "%", "")
@@ -187,14 +187,14 @@ Partial Public Class SegementationSimulation
         ' same formula and format. That makes each band's lower edge match the previous band's
         ' upper edge string for string, so bands neither overlap nor leave a gap. Any change to
         ' the rounding must be made in both the sum line and the previous line of every segment.
-        blnFound = CountSegmentC() > 0
+        blnFound = SegmentNumber_C > 0
         If blnFound Then
             SegmentQueryC = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
             ' The sums include every earlier segment even when that segment was skipped for having
             ' no members, so skipping one segment never shifts the bands after it. Example: A 0.2,
             ' B 0.3, C 0.1 give C a band from 50.00 to 60.00 even when B has no members.
-            PercentSumC = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousC = FormatNumber((SegmentAPercentage() + SegmentBPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumC = FormatNumber((PercentageA + PercentageB + PercentageC) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousC = FormatNumber((PercentageA + PercentageB) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberC = ""
             PercentPreviousC = Replace(PercentPreviousC, ",", ".")
             PercentPreviousC = Replace(PercentPreviousC, "%", "")
@@ -227,11 +227,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT D"
 
-        blnFound = CountSegmentD() > 0
+        blnFound = SegmentNumber_D > 0
         If blnFound Then
             SegmentQueryD = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumD = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousD = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumD = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousD = FormatNumber((PercentageA + PercentageB + PercentageC) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberD = ""
             PercentPreviousD = Replace(PercentPreviousD, ",", ".")
             PercentPreviousD = Replace(PercentPreviousD, "%", "")
@@ -264,11 +264,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT E"
 
-        blnFound = CountSegmentE() > 0
+        blnFound = SegmentNumber_E > 0
         If blnFound Then
             SegmentQueryE = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumE = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousE = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumE = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousE = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberE = ""
             PercentPreviousE = Replace(PercentPreviousE, ",", ".")
             PercentPreviousE = Replace(PercentPreviousE, "%", "")
@@ -301,11 +301,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT F"
 
-        blnFound = CountSegmentF() > 0
+        blnFound = SegmentNumber_F > 0
         If blnFound Then
             SegmentQueryF = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumF = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousF = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumF = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousF = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberF = ""
             PercentPreviousF = Replace(PercentPreviousF, ",", ".")
             PercentPreviousF = Replace(PercentPreviousF, "%", "")
@@ -338,11 +338,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT G"
 
-        blnFound = CountSegmentG() > 0
+        blnFound = SegmentNumber_G > 0
         If blnFound Then
             SegmentQueryG = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumG = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousG = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumG = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousG = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberG = ""
             PercentPreviousG = Replace(PercentPreviousG, ",", ".")
             PercentPreviousG = Replace(PercentPreviousG, "%", "")
@@ -375,11 +375,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT H"
 
-        blnFound = CountSegmentH() > 0
+        blnFound = SegmentNumber_H > 0
         If blnFound Then
             SegmentQueryH = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumH = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage() + SegmentHPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousH = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumH = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousH = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberH = ""
             PercentPreviousH = Replace(PercentPreviousH, ",", ".")
             PercentPreviousH = Replace(PercentPreviousH, "%", "")
@@ -412,11 +412,11 @@ Partial Public Class SegementationSimulation
 
 #Region " SEGMENT I"
 
-        blnFound = CountSegmentI() > 0
+        blnFound = SegmentNumber_I > 0
         If blnFound Then
             SegmentQueryI = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumI = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage() + SegmentHPercentage() + SegmentIPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousI = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage() + SegmentHPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumI = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH + PercentageI) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousI = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberI = ""
             PercentPreviousI = Replace(PercentPreviousI, ",", ".")
             PercentPreviousI = Replace(PercentPreviousI, "%", "")
@@ -451,11 +451,11 @@ Partial Public Class SegementationSimulation
 
         ' Segment J is the last band; its upper bound is the sum of all ten percentages, for
         ' example 100.00 when they add up to 1.
-        blnFound = CountSegmentJ() > 0
+        blnFound = SegmentNumber_J > 0
         If blnFound Then
             SegmentQueryJ = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            PercentSumJ = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage() + SegmentHPercentage() + SegmentIPercentage() + SegmentJPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            PercentPreviousJ = FormatNumber((SegmentAPercentage() + SegmentBPercentage() + SegmentCPercentage() + SegmentDPercentage() + SegmentEPercentage() + SegmentFPercentage() + SegmentGPercentage() + SegmentHPercentage() + SegmentIPercentage()) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentSumJ = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH + PercentageI + PercentageJ) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            PercentPreviousJ = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH + PercentageI) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
             MemberJ = ""
             PercentPreviousJ = Replace(PercentPreviousJ, ",", ".")
             PercentPreviousJ = Replace(PercentPreviousJ, "%", "")

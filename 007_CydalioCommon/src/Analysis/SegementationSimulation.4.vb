@@ -21,11 +21,11 @@ Partial Public Class SegementationSimulation
         ' The formula is a template whose tokens are replaced below. Every occurrence of a token
         ' is replaced, so the measure fills all three places where it appears.
         MyformulaList = "TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|, MEASURE_|)"
-        MyPercent = AddPercentage()
+        MyPercent = FormatedPercentageA
 
         ' When segment A found no members, the method returns an empty string instead of a query.
         ' Callers must handle this.
-        isFirstCase = MyFoundCountA <= 0
+        isFirstCase = SegmentNumber_A <= 0
         If isFirstCase Then
             myComplete = myTotal
             GoTo MyFinish
@@ -86,10 +86,10 @@ MyFinish:
 
         ' MyPercentSum is the cumulative share through this segment, scaled from a fraction to a
         ' percent: 0.2 + 0.3 gives "50.00%". The lower bound comes from AddPercentage.
-        MyPercentSum = FormatNumber((MyColumnCounted + MyCurrentCounted) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-        myPercentPrevious = AddPercentage()
+        MyPercentSum = FormatNumber((PercentageA + PercentageB) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+        myPercentPrevious = FormatedPercentageA
 
-        isFirstCase = MyFoundCountB <= 0
+        isFirstCase = SegmentNumber_B <= 0
         If isFirstCase Then
             myComplete = myTotal
             GoTo MyFinish
@@ -140,12 +140,12 @@ MyFinish:
         myTotal = String.Empty
         MyformulaList = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
 
-        ' The upper bound adds MyPreviousCounted, and the lower bound is B's upper bound. With
+        ' The upper bound adds PercentageC, and the lower bound is B's upper bound. With
         ' 0.2, 0.3 and 0.25, C covers 50.00 to 75.00.
-        MyPercentSum = FormatNumber((MyColumnCounted + MyCurrentCounted + MyPreviousCounted) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-        myPercentPrevious = FormatNumber((MyColumnCounted + MyCurrentCounted) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+        MyPercentSum = FormatNumber((PercentageA + PercentageB + PercentageC) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+        myPercentPrevious = FormatNumber((PercentageA + PercentageB) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-        isFirstCase = MyFoundCountC <= 0
+        isFirstCase = SegmentNumber_C <= 0
         If isFirstCase Then
             myComplete = myTotal
             GoTo MyFinish
@@ -196,11 +196,11 @@ MyFinish:
         MyformulaList = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
 
         ' Each segment's lower bound is the previous segment's upper bound, so the slices follow
-        ' on without overlap. Here D adds MyNextCounted to C's bound.
-        MyPercentSum = FormatNumber((MyColumnCounted + MyCurrentCounted + MyPreviousCounted + MyNextCounted) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-        myPercentPrevious = FormatNumber((MyColumnCounted + MyCurrentCounted + MyPreviousCounted) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+        ' on without overlap. Here D adds PercentageD to C's bound.
+        MyPercentSum = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+        myPercentPrevious = FormatNumber((PercentageA + PercentageB + PercentageC) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-        isFirstCase = MyFoundCountD <= 0
+        isFirstCase = SegmentNumber_D <= 0
         If isFirstCase Then
             myComplete = myTotal
             GoTo MyFinish

@@ -4,7 +4,7 @@ Namespace Analysis
 #Region " Functions "
 
         ''' <summary>
-        ''' Returns the query for segment E, or an empty string when SegementE_Count is zero or
+        ''' Returns the query for segment E, or an empty string when SegmentNumber_E is zero or
         ''' less. Callers must treat an empty string as "no query". The ByRef arguments are only
         ''' read here.
         ''' </summary>
@@ -25,12 +25,12 @@ Namespace Analysis
             ' Shares are fractions, so times 100 gives the percent TopPercent expects. For
             ' example, A..D = 0.2+0.15+0.1+0.05 gives 50.00, and adding E = 0.1 gives 60.00, which
             ' selects the members from 50% to 60%.
-            MyClientPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyQuantPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyClientPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyQuantPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
             ' The percents above are already computed, but an empty segment returns before they
             ' are used.
-            MyNoRecords = SegementE_Count <= 0
+            MyNoRecords = SegmentNumber_E <= 0
             If MyNoRecords Then
                 MyMdx = MySql
                 Return MyMdx
@@ -78,7 +78,7 @@ Namespace Analysis
 
         ''' <summary>
         ''' Same as segment E, with the bounds moved one segment on: the members between the
-        ''' cumulative share up to E and the share up to F. Empty when SegementF_Count is zero or
+        ''' cumulative share up to E and the share up to F. Empty when SegmentNumber_F is zero or
         ''' less.
         ''' </summary>
         Public Function GetMdxSegement_F_Found(ByRef MyColumnClause As String, ByRef MyWhereClause As String, ByRef MyDrilldownMember As String, ByRef MyDrilldownLevel As String, ByRef MyMeasure As String, ByRef MyCubeName As String, Optional ByVal MyMaxMembers As Integer = 500) As String
@@ -92,10 +92,10 @@ Namespace Analysis
             MySql = String.Empty
             MyMdxMeasure = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|)," & _
                            "TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            MyClientPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent + SegementF_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyQuantPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyClientPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyQuantPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            MyNoRecords = SegementF_Count <= 0
+            MyNoRecords = SegmentNumber_F <= 0
             If MyNoRecords Then
                 MyMdx = MySql
                 Return MyMdx
@@ -131,7 +131,7 @@ Namespace Analysis
 
         ''' <summary>
         ''' Same as segment E, with the bounds moved on: the members between the cumulative share up
-        ''' to F and the share up to G. Empty when SegementG_Count is zero or less.
+        ''' to F and the share up to G. Empty when SegmentNumber_G is zero or less.
         ''' </summary>
         Public Function GetMdxSegement_G_Found(ByRef MyColumnClause As String, ByRef MyWhereClause As String, ByRef MyDrilldownMember As String, ByRef MyDrilldownLevel As String, ByRef MyMeasure As String, ByRef MyCubeName As String, Optional ByVal MyMaxMembers As Integer = 500) As String
             Dim MyMdx As String = String.Empty
@@ -144,10 +144,10 @@ Namespace Analysis
             MySql = String.Empty
             MyMdxMeasure = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|)," & _
                            "TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            MyClientPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent + SegementF_Percent + SegementG_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyQuantPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent + SegementF_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyClientPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyQuantPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            MyNoRecords = SegementG_Count <= 0
+            MyNoRecords = SegmentNumber_G <= 0
             If MyNoRecords Then
                 MyMdx = MySql
                 Return MyMdx
@@ -183,7 +183,7 @@ Namespace Analysis
 
         ''' <summary>
         ''' Same as segment E, with the bounds moved on: the members between the cumulative share up
-        ''' to G and the share up to H. Empty when SegementH_Count is zero or less.
+        ''' to G and the share up to H. Empty when SegmentNumber_H is zero or less.
         ''' </summary>
         Public Function GetMdxSegement_H_Found(ByRef MyColumnClause As String, ByRef MyWhereClause As String, ByRef MyDrilldownMember As String, ByRef MyDrilldownLevel As String, ByRef MyMeasure As String, ByRef MyCubeName As String, Optional ByVal MyMaxMembers As Integer = 500) As String
             Dim MyMdx As String = String.Empty
@@ -196,10 +196,10 @@ Namespace Analysis
             MySql = String.Empty
             MyMdxMeasure = "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|)," & _
                            "TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
-            MyClientPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent + SegementF_Percent + SegementG_Percent + SegementH_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
-            MyQuantPercent = FormatNumber((SegementA_Percent + SegementB_Percent + SegementC_Percent + SegementD_Percent + SegementE_Percent + SegementF_Percent + SegementG_Percent) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyClientPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG + PercentageH) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            MyQuantPercent = FormatNumber((PercentageA + PercentageB + PercentageC + PercentageD + PercentageE + PercentageF + PercentageG) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            MyNoRecords = SegementH_Count <= 0
+            MyNoRecords = SegmentNumber_H <= 0
             If MyNoRecords Then
                 MyMdx = MySql
                 Return MyMdx

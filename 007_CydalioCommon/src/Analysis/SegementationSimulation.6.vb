@@ -38,26 +38,26 @@ Namespace Analysis
             ' The totals are treated as fractions and scaled to percent with two decimals. For
             ' example, totals summing to 0.8 give "80.00" and the previous sum of 0.65 gives
             ' "65.00", so the query keeps the band from 65% to 80%.
-            SumPercent = FormatNumber((Me.CountTotal + _
-                                       Me.CountTotalForeign + _
-                                       Me.CountTotalThreatened + _
-                                       Me.CountTotalExtinct + _
-                                       Me.CountTotalAccident + _
-                                       Me.TotalPesticideRelated + _
-                                       Me.TotalPopulation + _
-                                       Me.TotalNatural + _
-                                       Me.TotalUnknown) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            SumPercent = FormatNumber((Me.PercentageA + _
+                                       Me.PercentageB + _
+                                       Me.PercentageC + _
+                                       Me.PercentageD + _
+                                       Me.PercentageE + _
+                                       Me.PercentageF + _
+                                       Me.PercentageG + _
+                                       Me.PercentageH + _
+                                       Me.PercentageI) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            Previous = FormatNumber((Me.CountTotal + _
-                                     Me.CountTotalForeign + _
-                                     Me.CountTotalThreatened + _
-                                     Me.CountTotalExtinct + _
-                                     Me.CountTotalAccident + _
-                                     Me.TotalPesticideRelated + _
-                                     Me.TotalPopulation + _
-                                     Me.TotalNatural) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            Previous = FormatNumber((Me.PercentageA + _
+                                     Me.PercentageB + _
+                                     Me.PercentageC + _
+                                     Me.PercentageD + _
+                                     Me.PercentageE + _
+                                     Me.PercentageF + _
+                                     Me.PercentageG + _
+                                     Me.PercentageH) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            BFistTime = Me.TotalObservered <= 0
+            BFistTime = Me.SegmentNumber_I <= 0
 
             ' Callers get an empty string here and must not send it as a query.
             If BFistTime Then Return Skeleton
@@ -136,28 +136,28 @@ Namespace Analysis
             TopSkeleton =
                 "Except( TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|), PERCENT_|_SUM, MEASURE_|),TopPercent(TopCount({Descendants(MEMBER_|_NAME,LEVEL_|_NAME,SELF)},MAX_|_MEMBERS,MEASURE_|),PERCENT_|_PREVIOUS, MEASURE_|) )"
 
-            SumPercent = FormatNumber((Me.CountTotal + _
-                                       Me.CountTotalForeign + _
-                                       Me.CountTotalThreatened + _
-                                       Me.CountTotalExtinct + _
-                                       Me.CountTotalAccident + _
-                                       Me.TotalPesticideRelated + _
-                                       Me.TotalPopulation + _
-                                       Me.TotalNatural + _
-                                       Me.TotalUnknown + _
-                                       Me.TotalRisk) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            SumPercent = FormatNumber((Me.PercentageA + _
+                                       Me.PercentageB + _
+                                       Me.PercentageC + _
+                                       Me.PercentageD + _
+                                       Me.PercentageE + _
+                                       Me.PercentageF + _
+                                       Me.PercentageG + _
+                                       Me.PercentageH + _
+                                       Me.PercentageI + _
+                                       Me.PercentageJ) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            Previous = FormatNumber((Me.CountTotal + _
-                                     Me.CountTotalForeign + _
-                                     Me.CountTotalThreatened + _
-                                     Me.CountTotalExtinct + _
-                                     Me.CountTotalAccident + _
-                                     Me.TotalPesticideRelated + _
-                                     Me.TotalPopulation + _
-                                     Me.TotalNatural + _
-                                     Me.TotalUnknown) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            Previous = FormatNumber((Me.PercentageA + _
+                                     Me.PercentageB + _
+                                     Me.PercentageC + _
+                                     Me.PercentageD + _
+                                     Me.PercentageE + _
+                                     Me.PercentageF + _
+                                     Me.PercentageG + _
+                                     Me.PercentageH + _
+                                     Me.PercentageI) * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
 
-            BFistTime = Me.TotalTSNForeign <= 0
+            BFistTime = Me.SegmentNumber_J <= 0
 
             If BFistTime Then Return Skeleton
 

@@ -101,13 +101,13 @@ Namespace Analysis
             '       Expected Segements'
 
             'A
-            myIf = Me.NumberOfSelectedAttrA > 0
+            myIf = SegmentNumber_A > 0
             If myIf Then
                 MdxSelectA = ""
-                ' Two decimals with a leading digit turn PercentAttrA = 25 into "0.25", never
+                ' Two decimals with a leading digit turn SegmentContribution_A = 25 into "0.25", never
                 ' ".25". Only two decimals of the fraction survive, so shares are resolved to
                 ' whole percents.
-                PercentA = FormatNumber(Me.PercentAttrA * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentA = FormatNumber(SegmentContribution_A * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithA = ""
                 ' In a culture with a decimal comma, FormatNumber gives "0,25". MDX expects a
                 ' period as the decimal separator.
@@ -146,14 +146,14 @@ Namespace Analysis
             End If
 
             'A-B
-            myIf = Me.NumberOfSelectedAttrB > 0
+            myIf = SegmentNumber_B > 0
             If myIf Then
                 MdxSelectB = ""
-                ' Cut points are cumulative. With PercentAttrA = 20 and PercentAttrB = 30, the sum
+                ' Cut points are cumulative. With SegmentContribution_A = 20 and SegmentContribution_B = 30, the sum
                 ' here is "0.50" and the previous cut below is "0.20". On a base set of 400
                 ' members, B then covers the 81st to the 200th member by the measure.
-                PercentSumB = FormatNumber((Me.PercentAttrA + Me.PercentAttrB) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousB = FormatNumber(Me.PercentAttrA * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumB = FormatNumber((SegmentContribution_A + SegmentContribution_B) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousB = FormatNumber(SegmentContribution_A * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithB = ""
                 PercentPreviousB = Replace(PercentPreviousB, ",", ".")
                 PercentPreviousB = Replace(PercentPreviousB, "%", "")
@@ -182,7 +182,7 @@ Namespace Analysis
                 MdxWithB = MdxWithB & MdxSelectB & "|"
                 MdxWithB = MdxWithB & "'|"
                 MdxSelectB = ""
-                ' B is the cumulative cut minus the earlier cut. If PercentAttrB is 0, both cuts
+                ' B is the cumulative cut minus the earlier cut. If SegmentContribution_B is 0, both cuts
                 ' are equal and B-expected aggregates an empty set.
                 MdxSelectB = MdxSelectB & "Except(|"
                 MdxSelectB = MdxSelectB & "[PP-SEG-EXPECTED-A-B]"
@@ -210,14 +210,14 @@ Namespace Analysis
             End If
 
             'A-B-C
-            myIf = Me.NumberOfSelectedAttrC > 0
+            myIf = SegmentNumber_C > 0
             If myIf Then
                 MdxSelectC = ""
                 ' C follows the same pattern as B, with the sum running through C and the previous
                 ' cut through B. D to J each extend both sums by one more share, in fixed letter
                 ' order.
-                PercentSumC = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousC = FormatNumber((Me.PercentAttrA + Me.PercentAttrB) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumC = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousC = FormatNumber((SegmentContribution_A + SegmentContribution_B) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithC = ""
                 PercentPreviousC = Replace(PercentPreviousC, ",", ".")
                 PercentPreviousC = Replace(PercentPreviousC, "%", "")
@@ -267,11 +267,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D
-            myIf = Me.NumberOfSelectedAttrD > 0
+            myIf = SegmentNumber_D > 0
             If myIf Then
                 MdxSelectD = ""
-                PercentSumD = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousD = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumD = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousD = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithD = ""
                 PercentPreviousD = Replace(PercentPreviousD, ",", ".")
                 PercentPreviousD = Replace(PercentPreviousD, "%", "")
@@ -319,11 +319,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E
-            myIf = Me.NumberOfSelectedAttrE > 0
+            myIf = SegmentNumber_E > 0
             If myIf Then
                 MdxSelectE = ""
-                PercentSumE = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousE = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumE = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousE = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithE = ""
                 PercentPreviousE = Replace(PercentPreviousE, ",", ".")
                 PercentPreviousE = Replace(PercentPreviousE, "%", "")
@@ -371,11 +371,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E-F
-            myIf = Me.NumberOfSelectedAttrF > 0
+            myIf = SegmentNumber_F > 0
             If myIf Then
                 MdxSelectF = ""
-                PercentSumF = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousF = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumF = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousF = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithF = ""
                 PercentPreviousF = Replace(PercentPreviousF, ",", ".")
                 PercentPreviousF = Replace(PercentPreviousF, "%", "")
@@ -423,11 +423,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E-F-G
-            myIf = Me.NumberOfSelectedAttrG > 0
+            myIf = SegmentNumber_G > 0
             If myIf Then
                 MdxSelectG = ""
-                PercentSumG = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousG = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumG = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousG = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithG = ""
                 PercentPreviousG = Replace(PercentPreviousG, ",", ".")
                 PercentPreviousG = Replace(PercentPreviousG, "%", "")
@@ -475,11 +475,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E-F-G-H
-            myIf = Me.NumberOfSelectedAttrH > 0
+            myIf = SegmentNumber_H > 0
             If myIf Then
                 MdxSelectH = ""
-                PercentSumH = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG + Me.PercentAttrH) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousH = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumH = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousH = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithH = ""
                 PercentPreviousH = Replace(PercentPreviousH, ",", ".")
                 PercentPreviousH = Replace(PercentPreviousH, "%", "")
@@ -527,11 +527,11 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E-F-G-H-I
-            myIf = Me.NumberOfSelectedAttrI > 0
+            myIf = SegmentNumber_I > 0
             If myIf Then
                 MdxSelectI = ""
-                PercentSumI = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG + Me.PercentAttrH + Me.PercentAttrI) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousI = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG + Me.PercentAttrH) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumI = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H + SegmentContribution_I) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousI = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithI = ""
                 PercentPreviousI = Replace(PercentPreviousI, ",", ".")
                 PercentPreviousI = Replace(PercentPreviousI, "%", "")
@@ -579,14 +579,14 @@ Namespace Analysis
             End If
 
             'A-B-C-D-E-F-G-H-I-J
-            myIf = Me.NumberOfSelectedAttrJ > 0
+            myIf = SegmentNumber_J > 0
             If myIf Then
                 MdxSelectJ = ""
                 ' TopCount cannot return more members than its set holds. If the shares add up to
                 ' more than 100, both fractions can pass 1. Both cuts are then the whole base set,
                 ' and the segment comes out empty.
-                PercentSumJ = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG + Me.PercentAttrH + Me.PercentAttrI + Me.PercentAttrJ) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                PercentPreviousJ = FormatNumber((Me.PercentAttrA + Me.PercentAttrB + Me.PercentAttrC + Me.PercentAttrD + Me.PercentAttrE + Me.PercentAttrF + Me.PercentAttrG + Me.PercentAttrH + Me.PercentAttrI) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentSumJ = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H + SegmentContribution_I + SegmentContribution_J) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                PercentPreviousJ = FormatNumber((SegmentContribution_A + SegmentContribution_B + SegmentContribution_C + SegmentContribution_D + SegmentContribution_E + SegmentContribution_F + SegmentContribution_G + SegmentContribution_H + SegmentContribution_I) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
                 MdxWithJ = ""
                 PercentPreviousJ = Replace(PercentPreviousJ, ",", ".")
                 PercentPreviousJ = Replace(PercentPreviousJ, "%", "")

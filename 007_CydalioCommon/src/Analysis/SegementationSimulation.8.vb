@@ -7,7 +7,7 @@ Namespace Analysis
         ''' <summary>
         ''' Returns the query for segment A: the top SegmentAPercent share, by MyMeasure, of the
         ''' non-empty members below MyDrilldownMember at MyDrilldownLevel. Returns an empty string
-        ''' when SegmentASize is not above zero.
+        ''' when SegmentContribution_A is not above zero.
         ''' </summary>
         Public Function GetMdxSegement_A_Expected(ByRef MyColumnClause As String, _
                                                   ByRef MyWhereClause As String, _
@@ -31,7 +31,7 @@ Namespace Analysis
 
             ' A size of zero or less skips every step below, so the result stays empty and
             ' FormatMdx is never called.
-            bContinue = (Me.SegmentASize > 0)
+            bContinue = (SegmentContribution_A > 0)
 
             If bContinue Then
                 MyMdx &= "SELECT|"
@@ -48,7 +48,7 @@ Namespace Analysis
 
                 ' The percentage becomes a fraction with two decimals, e.g. 25 gives 0.25, which
                 ' the query multiplies by the member count.
-                MyPercent = FormatNumber(Me.SegmentAPercent * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercent = FormatNumber(Me.SegmentContribution_A * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
                 MySetsClause = ""
 
@@ -109,7 +109,7 @@ Namespace Analysis
             bContinue = Not String.IsNullOrEmpty(MyMdx)
 
             If bContinue Then
-                MyMdx = Me.FormatMdx(MyMdx)
+                MyMdx = RemoveMdxDelimiters(MyMdx)
             End If
 
             GetMdxSegement_A_Expected = MyMdx
@@ -119,7 +119,7 @@ Namespace Analysis
         ''' <summary>
         ''' Returns the query for segment B: the members inside the combined SegmentAPercent plus
         ''' SegmentBPercent share but outside the top SegmentAPercent share. Returns an empty string
-        ''' when SegmentBSize is not above zero.
+        ''' when SegmentContribution_B is not above zero.
         ''' </summary>
         Public Function GetMdxSegement_B_Expected(ByRef MyColumnClause As String, _
                                    ByRef MyWhereClause As String, _
@@ -142,7 +142,7 @@ Namespace Analysis
             MyHeader = ""
             MyRowSet = ""
 
-            bContinue = (Me.SegmentBSize > 0)
+            bContinue = (SegmentContribution_B > 0)
 
             If bContinue Then
                 MyMdx &= "SELECT|"
@@ -156,8 +156,8 @@ Namespace Analysis
 
                 ' Segment B's outer boundary is the combined share, e.g. 20 and 30 give 0.50,
                 ' while the segment A share below stays 0.20.
-                MyPercentpgvs = FormatNumber((Me.SegmentAPercent + Me.SegmentBPercent) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
-                MyPercent = FormatNumber(Me.SegmentAPercent * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercentpgvs = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B) * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
+                MyPercent = FormatNumber(Me.SegmentContribution_A * 0.01, 2, TriState.True, TriState.False, TriState.True) & "%"
 
                 MySetsClause = ""
 
@@ -239,7 +239,7 @@ Namespace Analysis
             bContinue = Not String.IsNullOrEmpty(MyMdx)
 
             If bContinue Then
-                MyMdx = Me.FormatMdx(MyMdx)
+                MyMdx = RemoveMdxDelimiters(MyMdx)
             End If
 
             GetMdxSegement_B_Expected = MyMdx

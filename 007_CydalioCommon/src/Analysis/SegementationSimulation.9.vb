@@ -25,7 +25,7 @@ Partial Public Class SegementationSimulation
         SetClauseFinalResult = ""
 
         ' When no C members are expected, no query is built and an empty string is returned.
-        AddNonEmptyFlag = (Me.SegmentCExpected > 0)
+        AddNonEmptyFlag = (SegmentContribution_C > 0)
         If AddNonEmptyFlag Then
             SelectClause = SelectClause + "SELECT|"
             ' A comma and the rows axis follow, so the caller's column clause must be a complete
@@ -43,8 +43,8 @@ Partial Public Class SegementationSimulation
 
             ' Percentages are turned into fractions. For example, A = 20, B = 30 and C = 20 give
             ' "0.70" and "0.50" after cleanup. The "%" is added and then stripped again.
-            PercentSumString = FormatNumber((Me.PercentSegmentA + Me.PercentSegmentB + Me.PercentSegmentC) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
-            PercentPreviousString = FormatNumber((Me.PercentSegmentA + Me.PercentSegmentB) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
+            PercentSumString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
+            PercentPreviousString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
 
             SetClauseStandard = ""
 
@@ -128,7 +128,7 @@ Partial Public Class SegementationSimulation
         ' pieces should keep that delimiter.
         AddNonEmptyFlag = Not String.IsNullOrEmpty(SelectClause)
         If AddNonEmptyFlag Then
-            SelectClause = MdxSetClauseBuilder(SelectClause)
+            SelectClause = RemoveMdxDelimiters(SelectClause)
         End If
 
         Return SelectClause
@@ -155,7 +155,7 @@ Partial Public Class SegementationSimulation
         SetClauseFinalResult = ""
 
         ' When no D members are expected, an empty string is returned.
-        AddNonEmptyFlag = (Me.SegmentDExpected > 0)
+        AddNonEmptyFlag = (SegmentContribution_D > 0)
         If AddNonEmptyFlag Then
             SelectClause = SelectClause + "SELECT|"
             SelectClause = SelectClause + MyColumnClause + "|"
@@ -168,8 +168,8 @@ Partial Public Class SegementationSimulation
 
             ' D works the same way with one more segment. For example, A = 20, B = 30, C = 20 and
             ' D = 15 give "0.85" for the sum and "0.70" for the previous share.
-            PercentSumString = FormatNumber((Me.PercentSegmentA + Me.PercentSegmentB + Me.PercentSegmentC + Me.PercentSegmentD) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
-            PercentPreviousString = FormatNumber((Me.PercentSegmentA + Me.PercentSegmentB + Me.PercentSegmentC) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
+            PercentSumString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C + Me.SegmentContribution_D) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
+            PercentPreviousString = FormatNumber((Me.SegmentContribution_A + Me.SegmentContribution_B + Me.SegmentContribution_C) * 0.01, 2, TriState.True, TriState.False, TriState.True) + "%"
 
             SetClauseStandard = ""
 
@@ -238,7 +238,7 @@ Partial Public Class SegementationSimulation
 
         AddNonEmptyFlag = Not String.IsNullOrEmpty(SelectClause)
         If AddNonEmptyFlag Then
-            SelectClause = MdxSetClauseBuilder(SelectClause)
+            SelectClause = RemoveMdxDelimiters(SelectClause)
         End If
 
         Return SelectClause
