@@ -150,6 +150,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
 #Region " Query "
         Friend Function Execute() As CellSet
             If IsWord("EVALUATE") OrElse IsWord("DEFINE") Then Fail("it evaluates MDX only, not DAX")
+            If IsWord("DRILLTHROUGH") Then Fail("DRILLTHROUGH is not supported")
             If IsWord("WITH") Then Fail("calculated members and sets (WITH) are not supported")
             Expect("SELECT")
             Dim start = Pos
