@@ -18,6 +18,15 @@ Namespace ObjectModel
         Private mvarCatalogItems As CatalogItems
         Private mvarIsConnected As Boolean
 
+        ''' <summary>
+        ''' A server as registered: its display name and the URL that Connect completes.
+        ''' </summary>
+        Public Sub New(ByVal MyServerName As String, ByVal MyUrl As String)
+            mvarServerName = MyServerName
+            mvarUrl = MyUrl
+            Me.Url = MyUrl
+        End Sub
+
 
         Private Const WSDL2005 As String = "/ReportService2005.asmx"
         Private Const WSDL2000 As String = "/ReportService.asmx"

@@ -6,6 +6,7 @@ Imports System.Xml.Serialization
 Namespace ReportingServices2005
 
     ' The report server's web methods: each one as a SOAP call, its Async form and its Completed event.
+    <System.Web.Services.WebServiceBinding(Name:="ReportingService2005Soap", [Namespace]:="http://schemas.microsoft.com/sqlserver/2005/06/30/reporting/reportingservices")>
     Partial Public Class ReportingService2005
 
         Private Const Ns As String = "http://schemas.microsoft.com/sqlserver/2005/06/30/reporting/reportingservices"
