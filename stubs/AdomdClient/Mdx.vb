@@ -816,10 +816,12 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return result
         End Function
 
-        ''' <summary>A number or the value of the cell at the tuple and the expression's members (a measure).</summary>
+        ''' <summary>A number, or the value of the cell at the current members, the tuple and the
+        ''' expression's members (a measure); an empty cell ranks below any value.</summary>
         Private Function Numeric(t As Member(), expression As Object) As Double
             If TypeOf expression Is Double Then Return CDbl(expression)
-            Dim value = CellValue(t.Concat(ToSet(expression).FirstOrDefault()))
+            Dim members = t.Concat(If(ToSet(expression).FirstOrDefault(), New Member() {})).ToList()
+            Dim value = CellValue(Current.Where(Function(c) Not members.Any(Function(m) m.Hierarchy Is c.Key)).Select(Function(c) c.Value).Concat(members))
             Return If(value Is Nothing, Double.MinValue, CDbl(value))
         End Function
 
