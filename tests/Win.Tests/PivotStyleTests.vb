@@ -1,0 +1,31 @@
+Imports Xunit
+Imports Cydalio.Win.OLAP
+
+''' <summary>
+''' Table styling (job 22): a cell style is stored as one key:value line and read back.
+''' </summary>
+Public Class PivotStyleTests
+
+    <Fact>
+    Public Sub CellStyleLineReadsBackFontColoursAndGradient()
+        Dim Saved As New PivotCellStyle()
+        Saved.Font = New Font("Tahoma", 10, FontStyle.Bold, GraphicsUnit.Point)
+        Saved.BackColor1 = Color.FromArgb(10, 20, 30)
+        Saved.BackColor2 = Color.FromArgb(40, 50, 60)
+        Saved.ForeColor = Color.FromArgb(70, 80, 90)
+        Saved.BorderColor = Color.FromArgb(100, 110, 120)
+        Saved.GradientMode = Cydalio.Win.Controls.LinearGradientMode.Vertical
+
+        Dim Read As New PivotCellStyle()
+        Read.ParseString(Saved.BuildString())
+
+        Assert.Equal(10.0F, Read.Font.Size)
+        Assert.Equal(FontStyle.Bold, Read.Font.Style)
+        Assert.Equal(Saved.BackColor1.ToArgb(), Read.BackColor1.ToArgb())
+        Assert.Equal(Saved.BackColor2.ToArgb(), Read.BackColor2.ToArgb())
+        Assert.Equal(Saved.ForeColor.ToArgb(), Read.ForeColor.ToArgb())
+        Assert.Equal(Saved.BorderColor.ToArgb(), Read.BorderColor.ToArgb())
+        Assert.Equal(Cydalio.Win.Controls.LinearGradientMode.Vertical, Read.GradientMode)
+    End Sub
+
+End Class
