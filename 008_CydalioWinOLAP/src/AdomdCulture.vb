@@ -4,24 +4,6 @@ Imports Cydalio.Common.Constants
 
 Partial Public Class AdomdCulture : Inherits ResetCulture
 
-    ''' <summary>
-    ''' Base reset runs first, then the resource culture is set, so the panel texts follow this
-    ''' class's culture rather than whatever the base leaves behind.
-    ''' </summary>
-    Public Overrides Sub ResetLanguage()
-
-        MyBase.ResetLanguage()
-
-        ' Only reached with no culture chosen yet; after the Languages setter the culture is never
-        ' Nothing, so this branch is skipped there.
-        If mvarCulture Is Nothing Then
-            mvarCulture = CultureInfo.CurrentCulture
-            mvarCulture = CultureInfo.CreateSpecificCulture("")
-        End If
-
-        My.Resources.PowerPanels.Culture = mvarCulture
-
-    End Sub
 
     ''' <summary>
     ''' The getter returns the local field, which is stored only after the base setter has run.
@@ -191,12 +173,5 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
         End Set
     End Property
 
-    ''' <summary>
-    ''' Returns the base type so callers can hold any culture class; the language goes straight to
-    ''' the constructor.
-    ''' </summary>
-    Public Shared Overloads Function CreateInstance(ByVal MyLanguage As LanguageEnum) As ResetCulture
-        Return New AdomdCulture(MyLanguage)
-    End Function
 
 End Class

@@ -12,7 +12,7 @@ Imports Cydalio.Common.Graph
 ''' Pivot graph bound to an ADOMD.NET pivot table; drill menus, tooltips and query properties
 ''' all come from the owning AdomdPivotTable.
 ''' </summary>
-Public Class AdomdPivotGraph
+Partial Public Class AdomdPivotGraph
 
     Inherits Cydalio.Win.OLAP.PivotGraph
 
@@ -49,33 +49,8 @@ Public Class AdomdPivotGraph
         'Nothing on Refresh
     End Sub
 
-    Public ReadOnly Property AdomdPivotTable As AdomdPivotTable
-
-        Get
-            If mvarOwner Is Nothing Then
-                Return Nothing
-            ElseIf mvarOwner.GetType Is GetType(AdomdPivotTable) Then
-                Return CType(mvarOwner, AdomdPivotTable)
-            Else
-                Return Nothing
-            End If
-        End Get
-
-    End Property
 
 
-    ''' <summary>
-    ''' Nothing when the owner is not an AdomdPivotTable.
-    ''' </summary>
-    Public Overrides ReadOnly Property QueryDataSource As Cydalio.Solutions.DataSource
-        Get
-            If Me.AdomdPivotTable Is Nothing Then
-                Return Nothing
-            Else
-                Return Me.AdomdPivotTable.QueryDataSource
-            End If
-        End Get
-    End Property
 
 
     ''' <summary>
@@ -95,18 +70,6 @@ Public Class AdomdPivotGraph
     End Property
 
 
-    ''' <summary>
-    ''' Empty string rather than Nothing when there is no ADOMD owner.
-    ''' </summary>
-    Public Overrides ReadOnly Property CommandText As String
-        Get
-            If Me.AdomdPivotTable Is Nothing Then
-                Return String.Empty
-            Else
-                Return Me.AdomdPivotTable.CommandText
-            End If
-        End Get
-    End Property
 
 
     Protected Overrides Sub OnPivotGraphMouseDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

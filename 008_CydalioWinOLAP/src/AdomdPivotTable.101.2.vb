@@ -1,68 +1,9 @@
 Imports System.Text
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
-    ''' <summary>
-    ''' Builds &lt;Data&gt; with one &lt;R&gt; per row and one &lt;C&gt; per column, then an
-    ''' optional &lt;Meta&gt; block of axes, hierarchies and levels. Each cell and name is the
-    ''' descriptor string from GetStaticMemberAsString, wrapped in CDATA.
-    ''' </summary>
-    Private Function SerializeSmartTableToXMLString(ByVal MySmartTable As SmartTable) As String
-        Dim MyStringBuilder As New StringBuilder(String.Empty)
-        If MySmartTable Is Nothing Then
-            Return MyStringBuilder.ToString
-        End If
-        Try
-            Dim MyColumnsCount As Integer = MySmartTable.ColumnsCount
-
-            ' The header carries the row count and the table-wide column count. For example, 2
-            ' rows and 3 columns give <Data R="2" C="3" >, followed by two <R> elements of
-            ' three <C> each.
-            MyStringBuilder.Append( _
-                       Replace( _
-                       Replace("<Data R=""$R"" C=""$C"" >", "$R", MySmartTable.Rows.Count), "$C", MyColumnsCount))
-            ' write data part
-            For Each MyRow As SmartRow In MySmartTable.Rows
-                MyStringBuilder.Append("<R>")
-                ' Every row writes exactly ColumnsCount cells, taken by index from the row, so
-                ' all rows come out the same width.
-                For i As Integer = 0 To MyColumnsCount - 1
-                    MyStringBuilder.Append( _
-                      Replace("<C><![CDATA[XXX]]></C>", "XXX", GetStaticMemberAsString(MyRow(i))))
-                Next
-                MyStringBuilder.Append("</R>")
-            Next
-            MyStringBuilder.Append("</Data>")
-            ' serialize metadata which is linked to data
-            If MySmartTable.Axes.Count > 0 Then
-                MyStringBuilder.Append("<Meta>")
-                For Each MyAxis As StaticAxis In MySmartTable.Axes
-                    MyStringBuilder.Append("<StaticAxis>")
-                    For Each MyStaticHierarchy As StaticHierarchy In MyAxis.Members
-                        MyStringBuilder.Append("<StaticHierarchy>")
-                        ' A hierarchy's own descriptor comes before its levels, so a reader
-                        ' meets <SH> ahead of the <StaticLevel> elements it contains.
-                        MyStringBuilder.Append(Replace("<SH><![CDATA[XXX]]></SH>", "XXX", GetStaticMemberAsString(MyStaticHierarchy)))
-                        For Each MyStaticLevel As StaticLevel In MyStaticHierarchy.Members
-                            MyStringBuilder.Append("<StaticLevel>")
-                            MyStringBuilder.Append(Replace("<SL><![CDATA[XXX]]></SL>", "XXX", GetStaticMemberAsString(MyStaticLevel)))
-                            MyStringBuilder.Append("</StaticLevel>")
-                        Next
-                        MyStringBuilder.Append("</StaticHierarchy>")
-                    Next
-                    MyStringBuilder.Append("</StaticAxis>")
-                Next
-                MyStringBuilder.Append("</Meta>")
-            End If
-        Catch ex As Exception
-            ' Any exception while building discards all output, so the caller gets the same
-            ' empty string as for a Nothing table and cannot tell a failure from no data.
-            Return String.Empty
-        End Try
-        Return MyStringBuilder.ToString
-    End Function
 
     ''' <summary>
     ''' Turns a cell, member, level or hierarchy into its descriptor string. Nothing and

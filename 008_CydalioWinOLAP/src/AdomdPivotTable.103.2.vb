@@ -15,7 +15,7 @@ Imports System.Text
 ''' <summary>
 ''' Classe destinata alla visualizzazione dei dati
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

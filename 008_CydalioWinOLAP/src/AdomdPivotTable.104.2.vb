@@ -8,7 +8,7 @@ Imports Cydalio.Solutions
 ''' Represents the Pivot Table in the OLAP User Interface
 ''' </summary>
 ''' <remarks></remarks>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 

@@ -8,7 +8,7 @@ Imports C1.Win.C1Chart.Extended
 ''' <summary>
 ''' Represent OLAP Pivot Table based on Microsoft ADOMD client
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -2,7 +2,7 @@ Option Strict Off
 Imports Cydalio.Olap.Data
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
     ''' <summary>

@@ -6,7 +6,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Common
 Imports Cydalio.Solutions
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -3,7 +3,7 @@ Imports C1.Win.C1FlexGrid
 Imports Microsoft.AnalysisServices
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -3,7 +3,7 @@ Imports Cydalio.Solutions
 Imports Microsoft.AnalysisServices.AdomdClient
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
     ''' <summary>
@@ -241,60 +241,7 @@ Public Class AdomdPivotTable
         End If
     End Sub
 
-    ''' <summary>
-    ''' True when a note is stored for the cell. Modes other than the two crossjoin modes always
-    ''' give False.
-    ''' </summary>
-    Private Function IsCellNoteDefined(ByVal MyRow As Integer, ByVal MyColumn As Integer) As Boolean
-        Dim n As PivotCellNote
 
-        n = Nothing
-
-        If Me.QueryUsage = QueryUsageMode.QueryByCrossjoin Then
-            If mvarPivotData Is Nothing Then
-                Return False
-            End If
-
-            If mvarPivotData.CellNotes Is Nothing Then
-                Return False
-            End If
-
-            If mvarPivotData.CellNotes.Count <= 0 Then
-                Return False
-            Else
-                n = mvarPivotData.CellNotes.Find(MyRow, MyColumn)
-            End If
-        ElseIf Me.QueryUsage = QueryUsageMode.NonEmptyCrossJoin Then
-            If Me.DisplayedData Is Nothing Then
-                Return False
-            End If
-
-            If Me.DisplayedData.CellNotes Is Nothing Then
-                Return False
-            End If
-
-            If Me.DisplayedData.CellNotes.Count <= 0 Then
-                Return False
-            Else
-                n = Me.DisplayedData.CellNotes.Find(MyRow, MyColumn)
-            End If
-        End If
-
-        Return Not n Is Nothing
-    End Function
-
-    ''' <summary>
-    ''' A single instance is created on first use and reused. Each call to GetCellNoteAtMouse
-    ''' overwrites the text of the object it returned before.
-    ''' </summary>
-    Private ReadOnly Property CellNote() As CellNote
-        Get
-            If mvarCellNote Is Nothing Then
-                mvarCellNote = New CellNote(String.Empty)
-            End If
-            Return mvarCellNote
-        End Get
-    End Property
 
     ''' <summary>
     ''' Returns Nothing when there is no note with text under the mouse. This also applies to

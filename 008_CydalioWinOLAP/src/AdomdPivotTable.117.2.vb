@@ -216,101 +216,12 @@ Partial Public Class AdomdPivotTable
 #Region "Query Event Handlers"
 
 #Region "Isolate Heirarchy"
-    Private Sub OnMenuFind(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim menuItem As ToolStripMenuItem
-        Dim handled As Boolean
 
-        If MySender Is Nothing Then Return
-        ' The exact type match means a subclass of ToolStripMenuItem is ignored.
-        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
-        menuItem = MySender
-        If menuItem Is Nothing Then Return
-
-        If Not menuItem.Tag Is Nothing Then
-
-            handled = True
-
-            ' Comparing True with the type test means FindMember runs only when the tag is a
-            ' Hierarchy. Any other tag does nothing.
-            If handled = (menuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)) Then
-                FindMember(CType(menuItem.Tag, Cydalio.Connectors.Olap.Hierarchy))
-            End If
-
-        Else
-            Return
-        End If
-
-    End Sub
-
-    Private Sub IsolateHeirarchy(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim menuItem As ToolStripMenuItem
-
-        If MySender Is Nothing Then Return
-        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
-        menuItem = MySender
-        If menuItem Is Nothing Then Return
-        If Not menuItem.Tag Is Nothing Then
-            ' Only a Hierarchy tag may start a hierarchy isolation.
-            If Not menuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then Return
-            IsolateMember(PivotTableOperations.Isolate_Heirarchy, menuItem.Tag)
-        Else
-            Return
-        End If
-
-    End Sub
 #End Region
 
 #Region "Isolate Members"
-    ''' <summary>
-    ''' This handler shares its name with the overload taking an operation and a tag. The call below
-    ''' resolves to that overload by its argument types.
-    ''' </summary>
-    Private Sub IsolateMember(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim menuItem As ToolStripMenuItem
 
-        If MySender Is Nothing Then Return
-        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
-        menuItem = MySender
-        If menuItem Is Nothing Then Return
-        If Not menuItem.Tag Is Nothing Then
-            ' The tag is passed on without a type check, unlike the hierarchy handler.
-            IsolateMember(PivotTableOperations.Isolate_Member, menuItem.Tag)
-        Else
-            Return
-        End If
 
-    End Sub
-
-    Private Sub IsolateMembers(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim menuItem As ToolStripMenuItem
-
-        If MySender Is Nothing Then Return
-        If Not MySender.GetType() Is GetType(ToolStripMenuItem) Then Return
-        menuItem = MySender
-        If menuItem Is Nothing Then Return
-        If Not menuItem.Tag Is Nothing Then
-            ' The tag is passed on without a type check.
-            IsolateMember(PivotTableOperations.Isolate_Members, menuItem.Tag)
-        Else
-            Return
-        End If
-
-    End Sub
-
-    Private Sub IsolateMemberMore(ByVal sender As Object, ByVal e As EventArgs)
-        Dim item As ToolStripMenuItem
-
-        If sender Is Nothing Then Return
-        If Not sender.GetType() Is GetType(ToolStripMenuItem) Then Return
-        item = CType(sender, ToolStripMenuItem)
-        If item Is Nothing Then Return
-        If Not item.Tag Is Nothing Then
-            ' The tag is passed on without a type check.
-            IsolateMember(PivotTableOperations.Isolate_Member_More, item.Tag)
-        Else
-            Return
-        End If
-    End Sub
 #End Region
 #End Region
 

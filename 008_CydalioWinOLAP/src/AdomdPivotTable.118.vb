@@ -4,7 +4,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Solutions.Win.Controls
 Imports Cydalio.OlapServer.Adomd
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "ExecuteRowsAsSnapshot"

@@ -5,7 +5,7 @@ Imports Cydalio.OlapServer
 Imports Cydalio.Olap.Data
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -9,7 +9,7 @@ Imports Cydalio.Connectors
 Imports Cydalio.OlapParser
 Imports Cydalio.Solutions
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

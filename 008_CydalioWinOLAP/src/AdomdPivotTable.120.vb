@@ -10,7 +10,7 @@ Imports C1.Win.C1SuperTooltip
 ''' Maps the cube's static grid objects onto FlexGrid cells, with header styles, icons and
 ''' measure number formats.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     <MethodImpl(MethodImplOptions.NoInlining)> _

@@ -7,7 +7,7 @@ Imports Cydalio.Connectors.Olap
 ''' Pivot table driven by its context menu. Each handler reads the clicked item's Tag, finds the
 ''' axis that holds the member, updates the parser for that axis, rebuilds it and reruns the query.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
     'Show member properties form
     Private Sub OnShowMemberProperties(ByVal MySender As Object, ByVal e As EventArgs)
@@ -144,69 +144,6 @@ Public Class AdomdPivotTable
     End Sub
 
     'Add or remove measures
-    Private Sub OnAddRemoveMeasures(ByVal MySender As Object, ByVal e As EventArgs)
-
-        Dim Hier As Hierarchy
-        Dim mem As Microsoft.AnalysisServices.AdomdClient.Member
-        Dim mnuButton As ToolStripMenuItem
-        Dim MyQuery As String
-
-        ' CType throws InvalidCastException if the sender is not a ToolStripMenuItem. A Nothing
-        ' sender gives Nothing and is caught by the next check.
-        mnuButton = CType(MySender, ToolStripMenuItem)
-
-        If mnuButton Is Nothing Then Exit Sub
-        If mnuButton.Tag Is Nothing Then Exit Sub
-
-        If mnuButton.Tag.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
-            mem = CType(mnuButton.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
-        Else
-            Exit Sub
-        End If
-
-        Hier = AdomdHelper.GetParentHeirarchy(Cube, mem)
-
-        If Hier Is Nothing Then Exit Sub
-
-        Dim MyObjs As New ParserObjects
-
-        MyObjs = CType(GetSelectMembers(Hier), ParserObjects)
-
-        ' A cancelled or empty selection leaves the axis as it was.
-        If MyObjs Is Nothing Then Exit Sub
-        If Not MyObjs.Count > 0 Then Exit Sub
-
-        MyQuery = String.Empty
-
-        Dim TblA As PivotAxisIndex
-
-        TblA = GetTableAxisIndex(mem)
-
-        If TblA = -2 Then Exit Sub
-
-        Dim goPHier As ParserHierarchy = Nothing
-
-        Select Case TblA
-            Case PivotAxisIndex.Columns
-                goPHier = CType(MdxParser.Columns.Hierarchies.Item(Hier.UniqueName), ParserHierarchy)
-                ' ReplaceMembers must come before BuildAxis, so the rebuilt axis reflects the new
-                ' selection.
-                MdxParser.Columns.ReplaceMembers(Hier, MyObjs)
-                MdxParser.Columns.BuildAxis(TblA, False)
-                MyQuery = mvarParserBuilder.BuildQuery()
-
-            Case PivotAxisIndex.Rows
-                goPHier = CType(MdxParser.Rows.Hierarchies.Item(Hier.UniqueName), ParserHierarchy)
-                MdxParser.Rows.ReplaceMembers(Hier, MyObjs)
-                MdxParser.Rows.BuildAxis(TblA, False)
-                MyQuery = mvarParserBuilder.BuildQuery()
-
-        End Select
-
-        If Not String.IsNullOrEmpty(MyQuery) Then
-            ExecuteQuery(MyQuery, False)
-        End If
-    End Sub
 
     'Add or remove members
     Private Sub OnAddRemoveMembers(ByVal MySender As Object, ByVal e As EventArgs)

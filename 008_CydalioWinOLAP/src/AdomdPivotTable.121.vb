@@ -1,7 +1,7 @@
 Imports Cydalio.Olap.Data
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Private Function GetStaticMemberFromObject(ByVal MyObject As Object, Optional ByVal MyTP As String = "CSM") As Object

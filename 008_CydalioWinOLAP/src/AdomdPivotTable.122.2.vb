@@ -13,7 +13,7 @@ Imports C1.Win.C1Chart
 ''' Represents a Windows control for viewing and manuipulating Pivot Tables.
 ''' </summary>
 ''' <remarks></remarks>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Private Function GetAddRemoveMembers(ByVal MyHierarchy As Hierarchy) As ParserObjects

@@ -6,7 +6,7 @@ Imports AdomdClient = Microsoft.AnalysisServices.AdomdClient
 ''' Represents an Adomd pivot table.
 ''' </summary>
 ''' <remarks></remarks>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Drag and drop support =========================================================================="

@@ -4,7 +4,7 @@ Imports Cydalio.Win.Controls
 Imports Cydalio.Common
 Imports Cydalio.OlapServer.Adomd
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region " Supporting Functions "

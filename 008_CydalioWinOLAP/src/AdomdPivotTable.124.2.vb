@@ -1,4 +1,4 @@
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Protected Overrides Sub AddLevels(ByVal ParentNode As System.Windows.Forms.ToolStripMenuItem)

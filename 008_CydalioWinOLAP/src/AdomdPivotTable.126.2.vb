@@ -7,59 +7,6 @@ Partial Public Class AdomdPivotTable
 
 #Region " MANAGE FILTERS "
 
-    ''' <summary>
-    ''' Returns the members picked for the given filter's hierarchy. Returns an empty collection
-    ''' when there is no hierarchy or no dialog is shown, and Nothing when the dialog is
-    ''' cancelled.
-    ''' </summary>
-    Public Overrides Function GetReportFilters(ByRef MyParserFilterMember As ParserFilterMember) As ParserObjects
-
-        Dim myMembers As Member = Nothing
-        Dim myFilterHierarchy As Hierarchy = Nothing
-        Dim myPivotFilter As PivotFilter
-
-        Dim myParserObjects As New ParserObjects
-
-        If MyParserFilterMember IsNot Nothing Then
-            If MyParserFilterMember.Hierarchy IsNot Nothing Then
-                myFilterHierarchy = MyParserFilterMember.Hierarchy
-                myMembers = Nothing
-            End If
-        End If
-
-        If myFilterHierarchy Is Nothing Then
-            Return myParserObjects
-        End If
-
-        myPivotFilter = Me.AdomdPivotGrid.ReportFilters.Item(ParserHelper.FormatUnique(MyParserFilterMember.Hierarchy))
-        ' The dialog opens only when this hierarchy has no report filter or its filter has no
-        ' member list; otherwise the empty collection is returned.
-        If myPivotFilter Is Nothing OrElse myPivotFilter.Members Is Nothing Then
-            Dim frm As New Source.DialogSelectFilterMembers(myFilterHierarchy, Me, True)
-
-            If MyParserFilterMember IsNot Nothing Then
-                Try
-                    frm.PivotGrid = Me.AdomdPivotGrid
-
-                    frm.Initialise(myMembers)
-
-                    If frm.ShowDialog = DialogResult.OK Then
-                        myParserObjects = CType(frm.SelectedParserObjects, ParserObjects)
-                    Else
-                        myParserObjects = Nothing
-                    End If
-                Finally
-                    If frm IsNot Nothing Then
-                        frm.Dispose()
-                    End If
-
-                End Try
-            End If
-        End If
-
-        Return myParserObjects
-
-    End Function
 
     Public Overrides Sub AddReportFilters(ByVal MyParserObjects As ParserObjects, Optional ByVal MyReplace As Boolean = False)
 

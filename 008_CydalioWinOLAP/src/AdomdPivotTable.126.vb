@@ -20,24 +20,20 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
     ''' </summary>
     Private WithEvents mvarAdomdMDXResult As AdomdMDXResult
 
-    Public Shared Function CreateInstance(ByVal MyDataSource As DataSource) As PivotTable
-        ' Building from a data source alone always uses QueryUsageMode.Default.
-        Return New AdomdPivotTable(MyDataSource, QueryUsageMode.Default)
-    End Function
 
-    Public Shared Function CreateInstance(ByVal MyQuery As PivotQuery) As PivotTable
+    Public Overloads Shared Function CreateInstance(ByVal MyQuery As PivotQuery) As PivotTable
         Return New AdomdPivotTable(MyQuery)
     End Function
 
-    Public Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyPivotData As PivotData, ByVal MyParserBuilder As ParserBuilder) As PivotTable
+    Public Overloads Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyPivotData As PivotData, ByVal MyParserBuilder As ParserBuilder) As PivotTable
         Return New AdomdPivotTable(MyDataSource, MyPivotData, MyParserBuilder)
     End Function
 
-    Public Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyParserBuilder As ParserBuilder) As PivotTable
+    Public Overloads Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyParserBuilder As ParserBuilder) As PivotTable
         Return New AdomdPivotTable(MyDataSource, MyParserBuilder)
     End Function
 
-    Public Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyPivotData As PivotData) As PivotTable
+    Public Overloads Shared Function CreateInstance(ByVal MyDataSource As DataSource, ByVal MyPivotData As PivotData) As PivotTable
         Dim MyPivotTable As AdomdPivotTable = Nothing
         MyPivotTable = New AdomdPivotTable(MyDataSource, MyPivotData)
         ' Only this overload returns Nothing instead of a table, when construction leaves

@@ -1,7 +1,7 @@
 Option Explicit On
 Partial Public Class AdomdPivotTable
     Inherits PivotTable
-    Public Shared Function CreateInstance(MySource As PivotTable) As PivotTable
+    Public Overloads Shared Function CreateInstance(MySource As PivotTable) As PivotTable
         Dim myTable As AdomdPivotTable
         Dim myStyle As Cydalio.Olap.Data.PivotStyle
         Dim myProperty As Cydalio.Olap.Data.PivotProperty

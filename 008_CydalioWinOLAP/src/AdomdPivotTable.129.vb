@@ -8,7 +8,7 @@ Imports Cydalio.Win.Controls
 Imports Cydalio.OlapServer.Adomd
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 Inherits PivotTable
 
 #Region " Refresh Query "

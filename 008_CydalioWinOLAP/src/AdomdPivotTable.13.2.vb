@@ -3,7 +3,7 @@ Imports C1.Win.C1FlexGrid
 Imports System.Data.SqlClient
 Imports Cydalio.Olap
 Imports Microsoft.AnalysisServices.AdomdClient
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 	Inherits PivotTable
 
 

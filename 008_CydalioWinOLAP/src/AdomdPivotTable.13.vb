@@ -1,7 +1,7 @@
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 

@@ -12,7 +12,7 @@ Imports Cydalio.Olap.Data
 Imports Microsoft.AnalysisServices.AdomdClient
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Cydalio.OlapParser
 Imports Cydalio.Olap.Data
 #End Region
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 

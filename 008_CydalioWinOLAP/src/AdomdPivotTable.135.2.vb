@@ -9,60 +9,11 @@ Imports Cydalio.OlapServer
 Imports Cydalio.OlapServer.Adomd
 Imports Cydalio.Solutions
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "PivotTable Overrides"
 
-    Public Overrides Function GetCellValue(ByVal MyRow As Integer, ByVal MyCol As Integer) As Object
-        'Manage special scenarios...
-        Dim mCellValue As Object = GetFlexGridCellTag(MyRow, MyCol)
-        ' An untagged cell has no cube data behind it, so the grid's own text is returned.
-        If mCellValue Is Nothing Then Return MyBase.GetCellValue(MyRow, MyCol)
-
-        Dim mdxCell As Microsoft.AnalysisServices.AdomdClient.Cell
-        Dim mStaticCell As StaticCell
-        ' Tags are matched by exact runtime type, so a subclass of any of these types falls
-        ' through and yields Nothing.
-        If mCellValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell) Then
-            mdxCell = CType(mCellValue, Microsoft.AnalysisServices.AdomdClient.Cell)
-            If mdxCell Is Nothing Then Return Nothing
-            If mdxCell.Value Is Nothing Then Return Nothing
-            If mdxCell.FormattedValue Is Nothing Then Return mdxCell.Value
-            If String.IsNullOrEmpty(mdxCell.FormattedValue) Then Return mdxCell.Value
-            ' If the grid text no longer matches the cube's formatted value, the grid text
-            ' wins over the cube cell.
-            If Not mdxCell.FormattedValue.Equals(MyBase.GetCellValue(MyRow, MyCol)) Then Return MyBase.GetCellValue(MyRow, MyCol)
-            ' A percentage returns the raw value rather than its text, e.g. 0.25 instead of
-            ' "25%".
-            If mdxCell.FormattedValue.Contains("%") Then
-                If IsNumeric(mdxCell.Value) Then Return mdxCell.Value
-                Return mdxCell.Value
-            End If
-            ' Numeric values are returned raw so callers can compute with them; only
-            ' non-numeric cells return formatted text.
-            If IsNumeric(mdxCell.Value) Then Return mdxCell.Value
-            Return mdxCell.FormattedValue
-        ElseIf mCellValue.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.MemberProperty) Then
-            Return MyBase.GetCellValue(MyRow, MyCol)
-        ElseIf mCellValue.GetType Is GetType(StaticCell) Then
-            mStaticCell = CType(mCellValue, StaticCell)
-            If mStaticCell.VA Is Nothing Then Return Nothing
-            If mStaticCell.FV Is Nothing Then Return mStaticCell.VA
-            If String.IsNullOrEmpty(mStaticCell.FV) Then Return mStaticCell.VA
-            ' A tag on a static cell must itself be a StaticCell, or this cast throws; the
-            ' result is both formatted values on two lines.
-            If mStaticCell.Tag IsNot Nothing Then Return mStaticCell.FV & vbCrLf & CType(mStaticCell.Tag, StaticCell).FV
-            If mStaticCell.FV.Contains("%") Then
-                If IsNumeric(mStaticCell.VA) Then Return mStaticCell.VA
-                Return mStaticCell.VA
-            End If
-            If IsNumeric(mStaticCell.VA) Then Return mStaticCell.VA
-            Return mStaticCell.FV
-        End If
-
-        Return Nothing
-    End Function
 
 #End Region
 
@@ -102,9 +53,6 @@ Public Class AdomdPivotTable
     End Sub
 
 
-    Private Sub ExportToExcel(ByRef MySender As C1FlexGrid)
-
-    End Sub
 
 
 #End Region

@@ -35,20 +35,6 @@ Partial Public Class AdomdPivotTable
         Me.DisplayMemberProperties()
     End Sub
 
-    ''' <summary>
-    ''' Headers are drawn before cell values, and the formatting steps run last.
-    ''' </summary>
-    Protected Overrides Sub PrepareDisplay()
-        Me.DisplayColHeader()
-        Me.DisplayRowHeader()
-        Me.DisplayCellValues()
-        Me.DisplayMemberProperties()
-        Me.DisplayExceptions()
-        Me.DisplaySegmentation()
-        Me.DisplayDataBars()
-        Me.DisplayIconSets()
-        Me.DisplayGridNumbers()
-    End Sub
 
     Protected Overrides Sub PrepareTableStyleDefaults()
         Me.TableStyleNameHeader.BackColor = System.Drawing.SystemColors.ControlLight
@@ -67,22 +53,6 @@ Partial Public Class AdomdPivotTable
 
 #Region " Private Functions "
 
-    ''' <summary>
-    ''' Without a result object, no query runs and no cell values are shown.
-    ''' </summary>
-    Private Sub DisplayCellValues()
-        If Not Me.AdomdMDXResult Is Nothing Then
-            Me.AdomdMDXResult.OpenConnection()
-            Me.SetQueryAndGetResult()
-            Me.PopulatePivotGrids()
-            Me.SetRowHeader(0, Me.FixedColCount, False)
-            Me.SetRowHeader(0, Me.FixedColCount, True)
-            Me.SetColHeader(0, Me.FixedRowCount, False)
-            Me.SetColHeader(0, Me.FixedRowCount, True)
-            Me.SetCellValues(Me.FixedRowCount, Me.FixedColCount)
-            Me.AdomdMDXResult.CloseConnection()
-        End If
-    End Sub
 
     Private Sub SetQueryAndGetResult()
         ' These fixed counts are the row and column offsets that DisplayCellValues uses right
@@ -109,10 +79,6 @@ Partial Public Class AdomdPivotTable
         Me.RowNames = Cydalio.Connectors.Olap.Helpers.GetRowNamesFromRows(Me.Result.Axes(1).Positions)
     End Sub
 
-    Private Sub DisplayMemberProperties()
-        Me.DisplayRowMemberProperties()
-        Me.DisplayColMemberProperties()
-    End Sub
 
     Private Sub DisplayRowMemberProperties()
         Dim MyIndex As Integer = 1 ' Start from 2nd property.
@@ -135,30 +101,10 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
-    Private Sub DisplayExceptions()
-        Me.DisplayRowHeaderExceptions()
-        Me.DisplayColHeaderExceptions()
-    End Sub
 
-    Private Sub DisplaySegmentation()
-        Me.DisplayRowHeaderSegmentation()
-        Me.DisplayColHeaderSegmentation()
-    End Sub
 
-    Private Sub DisplayDataBars()
 
-    End Sub
 
-    Private Sub DisplayIconSets()
-        Me.DisplayDataBars()
-        Me.DisplayRowHeaderIconSets()
-        Me.DisplayColHeaderIconSets()
-
-    End Sub
-
-    Private Sub DisplayGridNumbers()
-
-    End Sub
 
 #End Region
 

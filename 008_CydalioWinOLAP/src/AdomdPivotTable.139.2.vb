@@ -7,7 +7,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Win.OLAP.Charts
 Imports Cydalio.Connectors
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Public Sub PrepareGraph(ByVal Mygraph As PivotGraph)

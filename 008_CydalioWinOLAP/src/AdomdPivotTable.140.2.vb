@@ -21,7 +21,7 @@ Imports Cydalio.Win.OLAP.Derivations
 Imports Cydalio.OlapParser
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 
@@ -49,34 +49,7 @@ Public Class AdomdPivotTable
 
         Public Operation As OperationEnum
 
-        Public Sub New()
-            ' Unless a caller sets them, a new drag replaces, has no source or destination,
-            ' and targets the data axis.
-            Operation = OperationEnum.Replace
 
-            Source = Nothing
-            Destination = Nothing
-
-            PivotAxis = PivotAxisIndex.data
-
-        End Sub
-
-        ''' <summary>
-        ''' Returns a new drag object with the same DataObject, Source, Destination and
-        ''' PivotAxis as this one, but with the operation given by the caller, so this
-        ''' instance's own Operation stays unchanged.
-        ''' </summary>
-        Public Function Clone(ByVal MyOperation As OperationEnum) As PivotDragObject
-            Clone = New PivotDragObject
-            Clone.DataObject = DataObject
-
-            Clone.Source = Me.Source
-            Clone.Destination = Destination
-
-            Clone.Operation = MyOperation
-            Clone.PivotAxis = PivotAxis
-
-        End Function
 
     End Class
 
@@ -93,23 +66,7 @@ Public Class AdomdPivotTable
             mvarUniqueName = String.Empty
         End Sub
 
-        Public Property Type As CVSortEnum
-            Get
-                Type = mvarType
-            End Get
-            Set(value As CVSortEnum)
-                mvarType = value
-            End Set
-        End Property
 
-        Public Property Index As Integer
-            Get
-                Index = mvarIndex
-            End Get
-            Set(value As Integer)
-                mvarIndex = value
-            End Set
-        End Property
 
         Public Property UniqueName As String
             Get

@@ -1,7 +1,7 @@
 Imports Cydalio.Olap.Data
 Imports Cydalio.Common.Math.Statistics
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Toolstrip Event Handlers"
@@ -128,64 +128,6 @@ Public Class AdomdPivotTable
 
 #Region "Draw"
 
-    ''' <summary>
-    ''' Returns a new StringFormat on every call. The caller owns it and must dispose it.
-    ''' </summary>
-    Private Function GetDrawFormat(ByVal MyCellStyle As C1.Win.C1FlexGrid.CellStyle) As StringFormat
-        Dim sFormat As StringFormat = New StringFormat
-        With sFormat
-            ' Text stays on one line and is shortened with an ellipsis instead of wrapping.
-            .FormatFlags = StringFormatFlags.NoClip Or StringFormatFlags.NoWrap
-            .Trimming = StringTrimming.EllipsisCharacter
-            .LineAlignment = StringAlignment.Near
-            ' Center/Center remains the default for any TextAlign value not listed in the
-            ' Select below.
-            .LineAlignment = StringAlignment.Center
-            .Alignment = StringAlignment.Center
-
-            ' General alignments are drawn horizontally centred.
-            Select Case CInt(MyCellStyle.TextAlign)
-                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Center
-                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterTop
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Near
-                Case C1.Win.C1FlexGrid.TextAlignEnum.CenterBottom
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Far
-                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
-                    .Alignment = StringAlignment.Near
-                    .LineAlignment = StringAlignment.Center
-                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftTop
-                    .Alignment = StringAlignment.Near
-                    .LineAlignment = StringAlignment.Near
-                Case C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom
-                    .Alignment = StringAlignment.Near
-                    .LineAlignment = StringAlignment.Far
-                Case C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
-                    .Alignment = StringAlignment.Far
-                    .LineAlignment = StringAlignment.Center
-                Case C1.Win.C1FlexGrid.TextAlignEnum.RightTop
-                    .Alignment = StringAlignment.Far
-                    .LineAlignment = StringAlignment.Near
-                Case C1.Win.C1FlexGrid.TextAlignEnum.RightBottom
-                    .Alignment = StringAlignment.Far
-                    .LineAlignment = StringAlignment.Far
-                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralCenter
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Center
-                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralTop
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Near
-                Case C1.Win.C1FlexGrid.TextAlignEnum.GeneralBottom
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Far
-            End Select
-
-            Return sFormat
-        End With
-    End Function
 
 #End Region
 

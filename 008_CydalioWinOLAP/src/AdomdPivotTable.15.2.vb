@@ -6,7 +6,7 @@ Imports Conn = Cydalio.Connectors.Olap
 ''' <summary>
 ''' Pivot table over ADOMD.NET cell sets. Its pivot display override is sealed.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "   Display Results in Pivot Format (Nested Rows and Columns)"

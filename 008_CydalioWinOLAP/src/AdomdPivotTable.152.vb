@@ -2,7 +2,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 Imports Cydalio.OlapServer.Adomd
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

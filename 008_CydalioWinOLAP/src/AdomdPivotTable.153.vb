@@ -3,7 +3,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Common.Constants
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     'Utility functions for Menu

@@ -1,7 +1,7 @@
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Win.OLAP.Source
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Public Overrides Function GetReportFilters(ByRef MyParserFilterMember As OlapParser.ParserFilterMember) As OlapParser.ParserObjects
@@ -66,48 +66,6 @@ Public Class AdomdPivotTable
         Return rst
 
     End Function
-    Public Overrides Sub AddReportFilters(ByVal MyParserObjects As OlapParser.ParserObjects, Optional ByVal MyReplace As Boolean = False)
-        If MyParserObjects Is Nothing Then Exit Sub
-        Dim mvarHierarchyText As OlapParser.ParserHierarchy
-        Dim mvarParserObject As OlapParser.ParserObject
-        Dim mvarParserHierarchy As OlapParser.ParserHierarchy
-        Dim mvarAdded As Boolean
-        Dim mvarSQLDescription As String
-        If MyParserObjects.Count <= 0 Then Exit Sub
-        If Me.ReportView Is Nothing Then Exit Sub
-        If Me.ReportView.DefinedReportFilters Is Nothing Then Exit Sub
-        If MyReplace Then
-            ' Only the first object's hierarchy is removed. The other objects are assumed to
-            ' belong to the same hierarchy.
-            mvarHierarchyText = CType(MyParserObjects(0).ParserHierarchy, OlapParser.ParserHierarchy)
-            Me.ReportView.DefinedReportFilters.RemoveHierarchy(mvarHierarchyText.Hierarchy)
-        End If
-        mvarAdded = False
-        For Each mvarParserObject In MyParserObjects
-            If mvarParserObject.Hierarchy IsNot Nothing Then
-                ' Objects whose hierarchy is already used are skipped without notice, so a
-                ' hierarchy is never added twice.
-                If Not Me.HierarchyIsUsed(mvarParserObject.Hierarchy.UniqueName) Then
-                    mvarParserHierarchy = CType(mvarParserObject.ParserHierarchy, OlapParser.ParserHierarchy)
-                    If mvarParserHierarchy IsNot Nothing Then
-                        Me.ReportView.DefinedReportFilters.ParserObjects.Add(mvarParserObject)
-                        mvarAdded = True
-                    End If
-                End If
-            End If
-        Next
-        ' Refresh and re-query run only when at least one object was added.
-        If mvarAdded Then
-            Me.ReportView.DefinedReportFilters.Refresh(True)
-            mvarSQLDescription = CStr(mvarParserBuilder.SQLDescription)
-            ' An empty or missing query text skips execution, leaving the view refreshed but not
-            ' re-queried.
-            If Not String.IsNullOrEmpty(mvarSQLDescription) Then
-                ExecuteQuery(mvarSQLDescription, False)
-            End If
-        End If
-
-    End Sub
 
     Public Overrides Sub ReplaceParserFilter(ByRef MySource As OlapParser.ParserFilterMember, ByVal MyParserObjects As OlapParser.ParserObjects)
         Dim mvarParserObject As OlapParser.ParserObject

@@ -3,11 +3,11 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 Imports Cydalio.Win.OLAP.Source
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region " Filter Extensions "
-    Private Function ReplaceFilter(ByRef MyParserFilterMember As ParserFilterMember) As String
+    Private Overloads Function ReplaceFilter(ByRef MyParserFilterMember As ParserFilterMember) As String
         ' Lets the user pick the members of the filter hierarchy, puts them in the filter and returns the rebuilt filter string
         Dim hierarchy As Hierarchy
         Dim sFilterString As String

@@ -8,7 +8,7 @@ Imports Cydalio.OlapServer.Adomd
 Imports Cydalio.OlapParser
 Imports Cydalio.Connectors.Olap
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region " Report Filters and Subtotal Functions "

@@ -5,7 +5,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.OlapParser
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

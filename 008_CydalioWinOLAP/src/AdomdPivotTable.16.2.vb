@@ -2,7 +2,7 @@ Imports C1.Win.C1FlexGrid
 Imports Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
 

@@ -17,7 +17,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Connectors.Olap
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Display Data Methods"

@@ -5,7 +5,7 @@ Imports Cydalio.Solutions
 Imports Cydalio.OlapServer.Data.Adomd
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.OlapParser
 Imports Cydalio.Win.Controls
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -19,7 +19,7 @@ Imports Cydalio.OlapServer.Adomd
 
 #End Region
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -4,7 +4,7 @@ Imports Cydalio.Olap.Data
 ''' <summary>
 ''' Adds ADOMD-specific cell display and cube action handling on top of PivotTable.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
@@ -255,24 +255,6 @@ Public Class AdomdPivotTable
 
     End Function
 
-    Private Sub OnRunAction(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-        Dim mvarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-
-        If MySender Is Nothing Then Exit Sub
-        If Not MySender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then Exit Sub
-
-        mvarToolStripMenuItem = CType(MySender, System.Windows.Forms.ToolStripMenuItem)
-
-        If mvarToolStripMenuItem Is Nothing Then Exit Sub
-        If mvarToolStripMenuItem.Tag Is Nothing Then Exit Sub
-        ' Only a Tag of exactly this Action type raises RunButtonClick, with the action passed as
-        ' the payload. Any other sender or tag is ignored without error.
-        If Not mvarToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Connectors.Olap.Action) Then Exit Sub
-
-        OnPropertyChanged(Me, PivotTableEvents.RunButtonClick, mvarToolStripMenuItem.Tag)
-
-    End Sub
 
 
     Private Sub ExportToExcel(ByRef MySender As C1.Win.C1FlexGrid.C1FlexGrid)

@@ -15,7 +15,7 @@ Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1Ribbon
 Imports Cydalio.OlapParser
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
@@ -160,13 +160,5 @@ Public Class AdomdPivotTable
 
     End Sub
 
-    Public Overrides Property Languages() As LanguageEnum
-        Get
-
-        End Get
-        Set(ByVal value As LanguageEnum)
-
-        End Set
-    End Property
 
 End Class

@@ -13,22 +13,6 @@ Imports Cydalio.Solutions
 Partial Public Class AdomdPivotTable
     Inherits PivotTable
     Private mParser As Parser
-    ''' <summary>
-    ''' MyIndex is 1-based: 1 gives "A.", 26 "Z.", 27 "AA.", 28 "AB.". Two letters reach only
-    ''' index 702 ("ZZ.").
-    ''' </summary>
-    Private Function GetGridNumerPrefix(ByVal MyIndex As Integer) As String
-        Dim Alpha As String = ""
-        Dim MI As Integer = MyIndex - 1
-        Dim additional As Integer = CInt(Math.Floor(MI / 26))
-        Dim remaining As Integer = MI Mod 26
-        If additional > 0 Then
-            Alpha = Chr(64 + additional) & Chr(65 + remaining)
-        Else
-            Alpha = Chr(65 + remaining)
-        End If
-        Return String.Format("{0}.", Alpha)
-    End Function
 
     ''' <summary>
     ''' Filter flags are set before the grid checks, so they apply even when the grid is not yet
@@ -90,41 +74,8 @@ Partial Public Class AdomdPivotTable
         ExecuteSnapshotQuery()
     End Sub
 #Region "Query Parsing Process"
-    Protected Overrides Function ParseQueryAsSnapShot(ByVal pivotQuery As PivotQuery) As Boolean
-        If (pivotQuery.QueryUsageMode = QueryUsageMode.Batch) Then
-            Return False
-        End If
-        Dim xmlDoc As New XmlDocument
-        ' Malformed CurrentMdx throws here, before any section is read.
-        xmlDoc.LoadXml(pivotQuery.CurrentMdx)
-        ' Without a valid name no other section is read.
-        If (Not ParsePivotName(pivotQuery)) Then
-            Return False
-        End If
-        ParsePivotProperties(pivotQuery)
-        ParsePivotStyles(pivotQuery)
-        ParsePivotMeasures(pivotQuery)
-        ParsePivotParameters(pivotQuery)
-        ParsePivotGraphs(pivotQuery)
-        ParseCellNotes(pivotQuery)
-        ParsePivotShowModes(pivotQuery)
-        ' AndAlso short-circuits, so the row axis is not parsed when the column axis fails.
-        ' The same holds for the filter axis after the subcube axis.
-        If Not (ParseColumnAxis(pivotQuery) AndAlso ParseRowAxis(pivotQuery)) Then
-            Return False
-        End If
-        If Not (ParseSubcubeAxis(pivotQuery) AndAlso ParseFilterAxis(pivotQuery)) Then
-            Return False
-        End If
-        Return True
-    End Function
 
-    Private Sub ParsePivotGraphs(ByVal pivotQuery As PivotQuery)
-    End Sub
 
-    Private Function ParseSubcubeAxis(ByVal pivotQuery As PivotQuery) As Boolean
-        Return True
-    End Function
 
 #End Region
 

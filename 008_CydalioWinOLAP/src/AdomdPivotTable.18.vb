@@ -4,7 +4,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Olap.Data
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable : Inherits PivotTable
+Partial Public Class AdomdPivotTable : Inherits PivotTable
 
 
 	''' <summary>

@@ -13,7 +13,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 Imports C1.Win.C1FlexGrid
 Imports Cydalio.OlapServer.Common
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Cydalio.Connectors.Olap
 ''' <summary>
 ''' A PivotTable class that uses ADOMD to communicate with an OLAP server.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
 #Region "5. Display Method"

@@ -1,7 +1,7 @@
 Imports Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -9,7 +9,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 ''' Adds a summary line to the pivot grid and counts dimension members over row or column ranges
 ''' to size merged header spans.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Object Model Methods"

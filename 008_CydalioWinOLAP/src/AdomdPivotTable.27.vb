@@ -11,7 +11,7 @@ Imports C1.Win.C1SuperTooltip
 Imports Cydalio.Common
 Imports Cydalio.Olap
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "8. Position column fields"

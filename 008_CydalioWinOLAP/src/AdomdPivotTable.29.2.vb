@@ -9,7 +9,7 @@ Imports Cydalio.Win.OLAP.Settings
 ''' Pivot table whose row area is built from ADOMD.NET members. It adds span ranges and
 ''' connector rows on top of the base PivotTable layout.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -176,14 +176,5 @@ Partial Public Class AdomdPivotTable
     End Sub
 
 
-    ''' <summary>
-    ''' Runs the per-measure overload once for each measure; with no measures nothing is done.
-    ''' </summary>
-    Private Sub CreateColSumStyle(ByVal MyRange As PivotRange, ByVal MySpanCol As Integer)
-        If Me.PivotRange.PivotMeasures.Count = 0 Then Return
-        For Each MyMeasure As PivotMeasure In Me.PivotRange.PivotMeasures
-            Me.CreateColSumStyle(MyRange, MySpanCol, MyMeasure)
-        Next
-    End Sub
 
 End Class

@@ -104,27 +104,5 @@ Partial Public Class AdomdPivotTable
         End If
     End Sub
 
-    ''' <summary>
-    ''' Datainfo mode prepares nothing.
-    ''' </summary>
-    Private Sub PrepareMeasureData()
-        Select Case Me.QueryUsageMode
-            Case Solutions.QueryUsageMode.Adomd
-                If mvarCellSet Is Nothing Then Return
-                If mvarCellSet.Axes Is Nothing Then Return
-
-                ' Explode the Data Axis into Measures
-                If mvarCellSet.Axes.Count > 1 Then
-                    ' Measures are registered only when the cell set has exactly two axes.
-                    If mvarCellSet.Axes.Count <= 2 Then
-                        For Each myDataMember As PivotMeasure In Me.PivotLayout.PivotMeasures
-                            Me.AddPivotMeasure(myDataMember)
-                        Next
-                    End If
-                End If
-
-            Case Solutions.QueryUsageMode.Datainfo
-        End Select
-    End Sub
 
 End Class

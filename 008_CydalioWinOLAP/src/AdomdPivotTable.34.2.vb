@@ -7,7 +7,7 @@ Imports Cydalio.Common
 Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
@@ -292,69 +292,6 @@ Public Class AdomdPivotTable
         Me.CleanHorizontalGrid()
     End Sub
 
-    Protected Overridable Sub ExecuteAsPivot()
-
-        'Ensuring that Display Command is disabled
-        Me.mvarIsDisplayAvailable = False
-
-        Dim RequiredCube As Cube
-
-        ' Every exception from the cube switch and the query is caught and dropped, so callers
-        ' get no error signal from this method.
-        Try
-
-            ' Cube names are compared case-insensitively. A lookup failure is swallowed and
-            ' the current cube stays in use.
-            If Not String.IsNullOrEmpty(Me.PivotData.CubeName) _
-             AndAlso Not String.Equals(UCase(Me.PivotData.CubeName), UCase(Me.PivotData.Cube.Name)) Then
-                Try
-                    RequiredCube = CType(Me.Cube.Database.Cubes.Item(Me.PivotData.CubeName), Cube)
-                    If Not RequiredCube Is Nothing Then
-                        Me.PivotData.ChangeCube(RequiredCube)
-                    End If
-                Catch ocubenotfoundexception As System.Exception
-                    'ignore cube searching error
-                End Try
-            End If
-
-            ' Execute pivot query using the parser builder provided...
-            If Me.mvarParserBuilder Is Nothing Then
-
-                'Execute pivot query as a whole string
-                Me.ExecuteQuery(Me.PivotData.PivotQuery, True)
-                ' This path never touches MDXResult, so any previous result stays as it is.
-                Exit Sub
-            End If
-
-            'Clear previous mdx result cell data
-            If Not Me.MDXResult Is Nothing Then
-                ' The old result is disposed before a new one replaces the reference.
-                Me.MDXResult.DisposeMDX()
-            End If
-
-            'Init new mdx result
-            Me.MDXResult = New AdomdMDXResult(CType(Me.Cube, Cube))
-            'Execute pivot query using parser builder syntax
-            Me.MDXResult.LoadMDX(Me.PivotData.PivotQuery)
-
-            ' execute query
-            Me.MDXResult.ExecuteQuery(True)
-
-            ' Set page settings
-            Me.MDXResult.PagingMode = Me.SplitPivotPages
-            ' Paging settings are applied after the query runs and before Refresh.
-            Me.MDXResult.ColumnPageCount = Me.ColumnPageCount
-
-            Me.MDXResult.Refresh()
-
-            ' The method pauses 200 ms before returning on the parser path.
-            Threading.Thread.Sleep(200)
-
-        Catch ex As Exception
-
-        End Try
-
-    End Sub
 
     Public NotOverridable Overrides Sub ExecuteQuery()
 

@@ -4,7 +4,7 @@ Imports Cydalio.OlapParser
 Imports Cydalio.Olap.Query
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -7,7 +7,7 @@ Imports System
 Imports System.Threading.Thread
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region " Execute Query "
@@ -217,7 +217,6 @@ Public Class AdomdPivotTable
 
 #Region " Event OnAdomdMDXResult_ExecuteCancelled "
 
-    Public Property AdomdMDXResult() As AdomdMDXResult
 
     Private Sub OnAdomdMDXResult_ExecuteCancelled(ByRef MyCPAsynQuery As IMDXResult)
         mvarIsDisplayAvailable = False

@@ -3,7 +3,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Win.Controls
 Imports Cydalio.OLAP
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 
@@ -58,35 +58,5 @@ Public Class AdomdPivotTable
         End Try
     End Sub
 
-    Public NotOverridable Overrides Sub ExecuteQuery()
-        With mvarParserBuilder
-            ' Only gApplyMdx runs anything. The SQL and canceled results do nothing.
-            Select Case mvarParserBuilder.ShowedResult
-                Case ParserBuilderForm.ResultType.gApplyMdx
-                    ExecuteMdx()
-                Case ParserBuilderForm.ResultType.gApplySQL
 
-                Case ParserBuilderForm.ResultType.gApplyCanceled
-
-            End Select
-        End With
-    End Sub
-
-    Public NotOverridable Overrides Sub ExecuteQuery(ByVal MyMdxCommand As String, Optional ByVal MyRebuid As Boolean = False)
-        mvarIsDisplayAvailable = False
-        Try
-            If (PivotData IsNot Nothing) Then
-                PivotData.Cancel()
-            End If
-
-            PivotData.ExecuteMdx(MyMdxCommand, New Cydalio.Connectors.Olap.AdomdMDXResult(mvarSolution.Cube), MyRebuid)
-            PivotData.WithTotals = True
-            PivotData.SetCountTotal(IsCountTotal)
-            PivotData.SetCountSubTotal(IsCountSubTotal)
-            PivotData.Pump()
-            System.Threading.Thread.Sleep(200)
-        Catch ex As Exception
-
-        End Try
-    End Sub
 End Class

@@ -6,7 +6,7 @@ Imports Cydalio.Olap.OlapServer
 Imports Cydalio.OlapServer.Adomd
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "PivotGraph"

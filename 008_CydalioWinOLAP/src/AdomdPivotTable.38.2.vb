@@ -4,7 +4,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 ''' Pivot grid bound to an ADOMD.NET cell set. It can turn one measure of the grid into chart
 ''' data, reading cell values and header captions straight from the grid cells.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

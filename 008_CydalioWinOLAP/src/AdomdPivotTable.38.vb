@@ -8,7 +8,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 Imports System.Runtime.InteropServices
 Imports System.Xml
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
     ''' <summary>
     ''' Rebuilds both chart lists from the saved view. Each list is cleared before it is read,

@@ -8,7 +8,7 @@ Imports Cydalio.OlapParser
 ''' PivotTable variant for cubes read through ADOMD.NET. It overrides the level-menu click so
 ''' that the chosen level takes the place of a hierarchy on the row or column axis.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Protected Overridden"

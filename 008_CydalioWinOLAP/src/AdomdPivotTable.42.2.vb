@@ -2,173 +2,10 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 Imports Cydalio.OlapParser
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Drill Down to..."
-    ''' <summary>
-    ''' occurs when clicking the "Add Hierarchy to.." context menu item.
-    ''' </summary>
-    Protected Overrides Sub OnHierarchyClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim MySql As String
-
-        ' The Select Case below calls Tag.GetType, which would throw on Nothing, so an
-        ' untagged menu is dropped here.
-        If MenuDrillDowntoLevel.Tag Is Nothing Then Exit Sub
-
-        MySql = String.Empty
-
-        ' Cases are tried in order and compare exact types with Is, so a subclass of Member,
-        ' Hierarchy or PivotMember matches none of them and falls to Case Else.
-        Select Case True
-
-            Case MenuDrillDowntoLevel.Tag.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
-                'Process a drill-to-level request for a cube member
-                Dim myParentHierarchy As Hierarchy
-                Dim d As Microsoft.AnalysisServices.AdomdClient.Member
-                Dim MyMenu As System.Windows.Forms.ToolStripMenuItem
-                Dim myParserObjects As ParserObjects
-                Dim myHierarchyAxisIndex As PivotAxisIndex
-                Dim myPivotMember As PivotMember
-                Dim myAxisHierarchy As Hierarchy
-
-                ' CType throws on a sender of another type; the Nothing check only catches a
-                ' null sender.
-                MyMenu = CType(MySender, System.Windows.Forms.ToolStripMenuItem)
-                If MyMenu Is Nothing Then Exit Sub
-                If MyMenu.Tag Is Nothing Then Exit Sub
-                ' The clicked item must carry exactly a Hierarchy; it supplies the parser
-                ' objects, not the hierarchy added to the axis.
-                If Not MyMenu.Tag.GetType Is GetType(Hierarchy) Then Exit Sub
-
-                d = CType(MenuDrillDowntoLevel.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
-                myAxisHierarchy = CType(MyMenu.Tag, Hierarchy)
-
-                myParserObjects = New ParserObjects
-                myParserObjects = CType(GetParserObjects(myAxisHierarchy), ParserObjects)
-                ' An empty result means nothing can be added, so the table is left untouched.
-                If myParserObjects.Count <= 0 Then Exit Sub
-
-                ' For a cube member, the hierarchy added to the axis is the member's parent
-                ' hierarchy, not the one on the clicked item.
-                myParentHierarchy = AdomdHelper.GetParentHeirarchy(CubeSource, d)
-
-                ' All exits come before the filter axis is changed, so an early return leaves
-                ' the table as it was.
-                myHierarchyAxisIndex = GetTableAxisIndex(d)
-                If myHierarchyAxisIndex = PivotAxisIndex.Unknown Then Exit Sub
-
-                'Filter on the member being drilled
-                myPivotMember = New PivotMember(d.UniqueName, d.Caption, PivotAxisIndex.None, AdomdHelper.GetParentLevel(CubeSource, d))
-                ' The filter and dirty flag are set before the axis Refresh and before
-                ' mvarParserBuilder.Sql is read.
-                MyTable.FilterAxis.ParserObjects.Add(New ParserObject(myPivotMember))
-                MyTable.FilterAxis.IsDirty = True
-
-                ' Only Column and Row build a query. Any other index leaves MySql empty, so no
-                ' query runs, though the filter member added above stays.
-                Select Case myHierarchyAxisIndex
-                    Case PivotAxisIndex.Column
-                        MyTable.ColumnAxis.AddHierarchy(myParentHierarchy, myParserObjects)
-                        MyTable.ColumnAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-
-                    Case PivotAxisIndex.Row
-                        MyTable.RowAxis.AddHierarchy(myParentHierarchy, myParserObjects)
-                        MyTable.RowAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-                End Select
-
-            ' Unlike the member cases, this case adds no filter member; the tagged hierarchy
-            ' itself goes onto its axis.
-            Case MenuDrillDowntoLevel.Tag.GetType Is GetType(Hierarchy)
-                'Process a drill-to-hierarchy request
-                Dim myHierarchy As Hierarchy
-                Dim MyMenu As System.Windows.Forms.ToolStripMenuItem
-                Dim myParserObjects As ParserObjects
-                Dim myHierarchyAxisIndex As PivotAxisIndex
-                Dim myAxisHierarchy As Hierarchy
-
-                myHierarchy = CType(MenuDrillDowntoLevel.Tag, Hierarchy)
-
-                MyMenu = CType(MySender, System.Windows.Forms.ToolStripMenuItem)
-                If MyMenu Is Nothing Then Exit Sub
-                If MyMenu.Tag Is Nothing Then Exit Sub
-                If Not MyMenu.Tag.GetType Is GetType(Hierarchy) Then Exit Sub
-
-                myAxisHierarchy = CType(MyMenu.Tag, Hierarchy)
-
-                myParserObjects = New ParserObjects
-                myParserObjects = CType(GetParserObjects(myAxisHierarchy), ParserObjects)
-                If myParserObjects.Count <= 0 Then Exit Sub
-
-                myHierarchyAxisIndex = GetTableAxisIndex(myHierarchy)
-                If myHierarchyAxisIndex = PivotAxisIndex.Unknown Then Exit Sub
-
-                Select Case myHierarchyAxisIndex
-                    Case PivotAxisIndex.Row
-                        MyTable.RowAxis.AddHierarchy(myHierarchy, myParserObjects)
-                        MyTable.RowAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-
-                    Case PivotAxisIndex.Column
-                        MyTable.ColumnAxis.AddHierarchy(myHierarchy, myParserObjects)
-                        MyTable.ColumnAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-                End Select
-
-            Case MenuDrillDowntoLevel.Tag.GetType Is GetType(PivotMember)
-                'Process a drill-to-member request
-                Dim myPivotMember As PivotMember
-                Dim myHierarchy As Hierarchy
-                Dim MyMenu As System.Windows.Forms.ToolStripMenuItem
-                Dim myParserObjects As ParserObjects
-                Dim myHierarchyAxisIndex As PivotAxisIndex
-                Dim myAxisHierarchy As Hierarchy
-
-                myPivotMember = CType(MenuDrillDowntoLevel.Tag, PivotMember)
-                myHierarchy = myPivotMember.Hierarchy
-
-                MyMenu = CType(MySender, System.Windows.Forms.ToolStripMenuItem)
-                If MyMenu Is Nothing Then Exit Sub
-                If MyMenu.Tag Is Nothing Then Exit Sub
-                If Not MyMenu.Tag.GetType Is GetType(Hierarchy) Then Exit Sub
-
-                myParserObjects = New ParserObjects
-                myAxisHierarchy = CType(MyMenu.Tag, Hierarchy)
-                myParserObjects = CType(GetParserObjects(myAxisHierarchy), ParserObjects)
-                If myParserObjects.Count <= 0 Then Exit Sub
-
-                ' A PivotMember carries its own axis index, so no table lookup is needed.
-                myHierarchyAxisIndex = myPivotMember.AxisIndex
-                If myHierarchyAxisIndex = PivotAxisIndex.Unknown Then Exit Sub
-
-                'Indicate that the current member is being drilled
-                MyTable.FilterAxis.ParserObjects.Add(New ParserObject(myPivotMember))
-                MyTable.FilterAxis.IsDirty = True
-
-                Select Case myHierarchyAxisIndex
-                    Case PivotAxisIndex.Column
-                        MyTable.ColumnAxis.AddHierarchy(myHierarchy, myParserObjects)
-                        MyTable.ColumnAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-
-                    Case PivotAxisIndex.Row
-                        MyTable.RowAxis.AddHierarchy(myHierarchy, myParserObjects)
-                        MyTable.RowAxis.Refresh(myHierarchyAxisIndex, False)
-                        MySql = mvarParserBuilder.Sql
-                End Select
-
-            Case Else
-                Exit Sub
-        End Select
-
-        ' Reached with an empty string when no Row or Column case ran.
-        If String.IsNullOrEmpty(MySql) Then Exit Sub
-
-        ExecuteQuery(MySql, False)
-
-    End Sub
 #End Region
 
 #Region "QuickViews"
@@ -178,7 +15,7 @@ Public Class AdomdPivotTable
     ''' Builds the tooltip markup for the cell under the mouse. An empty string means no
     ''' tooltip.
     ''' </summary>
-    Protected Function GetToolStripString(ByRef MyCell As Microsoft.AnalysisServices.AdomdClient.Cell, ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer) As String
+    Protected Overloads Function GetToolStripString(ByRef MyCell As Microsoft.AnalysisServices.AdomdClient.Cell, ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer) As String
 
         Dim myPivotCell As AdomdPivotCell
         Dim MyString As String

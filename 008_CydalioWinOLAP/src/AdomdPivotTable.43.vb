@@ -10,7 +10,7 @@ Imports Cydalio.Common
 ''' for Microsoft OLAP.
 ''' </summary>
 ''' <seealso cref="Cydalio.Win.OLAP.PivotTable" />
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 End Class

@@ -262,23 +262,5 @@ Partial Public Class AdomdPivotTable
         Return myAdomdMembers
     End Function
 
-    ''' <summary>
-    ''' Records a row index as showing parent data. The Contains check keeps each index at most
-    ''' once, so repeated calls for the same row are harmless.
-    ''' </summary>
-    Private Sub SetDataParentStyleForRow(ByVal MyIndex As Integer)
-        If Me.mvarDataParentStyleRows.Contains (MyIndex) = False Then
-            Me.mvarDataParentStyleRows.Add (MyIndex)
-        End If
-    End Sub
 
-    ''' <summary>
-    ''' Column counterpart of SetDataParentStyleForRow. The column list likewise holds each index
-    ''' once.
-    ''' </summary>
-    Private Sub SetDataParentStyleForColumn(ByVal MyIndex As Integer)
-        If Me.mvarDataParentStyleCols.Contains (MyIndex) = False Then
-            Me.mvarDataParentStyleCols.Add (MyIndex)
-        End If
-    End Sub
 End Class

@@ -5,19 +5,6 @@ Imports Cydalio.Olap.Data
 Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
-    ''' <summary>
-    ''' Only Chart and Dashboard modes produce data; every other mode returns Nothing.
-    ''' </summary>
-    Private Function GetPivotGraphData(ByVal MySourceMeasure As PivotMeasure) As PivotGraphData
-        Select Case Me.QueryMode
-            Case Cydalio.Solutions.QueryUsageMode.Chart
-                Return GetPivotChartData(MySourceMeasure)
-            Case Cydalio.Solutions.QueryUsageMode.Dashboard
-                Return GetStackGraphData(MySourceMeasure)
-            Case Else
-                Return Nothing
-        End Select
-    End Function
 
     ''' <summary>
     ''' Builds one value grid for several selected measures, or hands off to the single-measure

@@ -5,7 +5,7 @@ Imports Cydalio.Olap.Common
 Imports Cydalio.OlapServer.Adomd
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     <MethodImpl(MethodImplOptions.NoInlining)> _

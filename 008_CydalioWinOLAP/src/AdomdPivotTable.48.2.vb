@@ -1,7 +1,7 @@
 Imports Cydalio.Solutions
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
     ''' <summary>

@@ -9,19 +9,8 @@ Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 
-    Private Function GetPivotGraphData(ByVal MySourceMeasures As PivotMeasures) As PivotGraphData
-        ' Only Dynamic and XMLA modes yield data; any other mode returns Nothing.
-        Select Case Me.QueryUsageMode
-            Case QueryUsageMode.Dynamic
-                Return GetPivotGraphDataDynamic(MySourceMeasures)
-            Case QueryUsageMode.XMLA
-                Return GetPivotGraphDataXMLA(MySourceMeasures)
-            Case Else
-                Return Nothing
-        End Select
-    End Function
 
-    Private Function GetPivotGraphData(ByVal MyPrimaryMeasures As PivotMeasures, ByVal MySecondaryMeasures As PivotMeasures) As PivotGraphData
+    Private Overloads Function GetPivotGraphData(ByVal MyPrimaryMeasures As PivotMeasures, ByVal MySecondaryMeasures As PivotMeasures) As PivotGraphData
         Select Case Me.QueryUsageMode
             Case QueryUsageMode.Dynamic
                 Return GetPivotGraphDataDynamic(MyPrimaryMeasures, MySecondaryMeasures)

@@ -8,7 +8,7 @@ Imports Cydalio.Olap
 Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -9,7 +9,7 @@ Imports Cydalio.Solutions
 Imports Cydalio.OlapParser
 #End Region ' Imports
 
-Public Class AdomdPivotTable : Inherits PivotTable
+Partial Public Class AdomdPivotTable : Inherits PivotTable
 
     ''' <summary>
     ''' Returns False when the filter axis is missing or empty, or when the parser ends up with

@@ -9,7 +9,7 @@ Imports Cydalio.OlapParser
 ''' Pivot table bound to an ADOMD cube. DataSource is cast to Cube wherever a member's hierarchy
 ''' or level is resolved.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

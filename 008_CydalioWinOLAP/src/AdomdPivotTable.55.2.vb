@@ -9,7 +9,7 @@ Imports Cydalio.Data
 Imports Cydalio.OLAP
 Imports Cydalio.OlapParser
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
@@ -86,25 +86,6 @@ cont:
 
     End Function
 
-    ''' <summary>
-    ''' True only when a calculated member's UniqueName equals the given name exactly. A missing
-    ''' or empty WithMember list gives False.
-    ''' </summary>
-    Private Function IsWithMember(ByVal MyUniqueName As String) As Boolean
-
-        If Not _PivotEngine.WithMember Is Nothing Then
-            If _PivotEngine.WithMember.Members.Count > 0 Then
-                For Each WDMB As PivotWithMember In _PivotEngine.WithMember.Members
-                    If WDMB.UniqueName = MyUniqueName Then
-                        Return True
-                    End If
-                Next
-            End If
-        End If
-
-        Return False
-
-    End Function
 
     ''' <summary>
     ''' Returns Nothing when there are no panel members, when the dialog ends without excludes,
@@ -215,28 +196,6 @@ cont:
         Return Nothing
     End Function
 
-    ''' <summary>
-    ''' Returns Nothing unless the user confirms the function dialog with OK.
-    ''' </summary>
-    Private Function GetParserFunction(Optional MyFunctionName As String = "") As Cydalio.OlapParser.ParserFunction
-
-        Dim SelectedFunction As Cydalio.OlapParser.ParserFunction = Nothing
-
-        Using FC As New FormFunctions(_PivotEngine.CubeEngine, Me._PivotEngine, Nothing, MyFunctionName, "", "")
-
-            FC.Initialize(Me.ImageListMembers)
-
-            If FC.ShowDialog(Me) = DialogResult.OK Then
-
-                SelectedFunction = CType(FC.ReturnFunction, Cydalio.OlapParser.ParserFunction)
-
-            End If
-
-        End Using
-
-        Return SelectedFunction
-
-    End Function
 
     Private Sub PrepareInternalExpandLevelsMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
         Try

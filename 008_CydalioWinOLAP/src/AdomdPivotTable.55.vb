@@ -3,7 +3,7 @@ Imports AdomdClient = Microsoft.AnalysisServices.AdomdClient
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 Imports Cydalio.OlapParser
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

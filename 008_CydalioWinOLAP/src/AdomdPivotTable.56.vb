@@ -3,14 +3,14 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Connectors.Olap
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
     ''' Returns an empty string when tooltips are turned off. Otherwise it returns markup with a
     ''' header, a level row, and optional measure and property sections.
     ''' </summary>
-    Protected Function GetToolStripString(ByRef MyMember As Member) As String
+    Protected Overloads Function GetToolStripString(ByRef MyMember As Member) As String
 
         Dim RetString As String
         Dim Title As String
@@ -157,42 +157,5 @@ Public Class AdomdPivotTable
 
     End Function
 
-    ''' <summary>
-    ''' Returns plain text rather than markup. The result is empty when the row has no drill-down
-    ''' members.
-    ''' </summary>
-    Friend Function GetToolStripString(ByVal MyRowIndex As Integer, ByVal MyColIndex As Integer) As String
-
-        Dim RetString As String
-        Dim LhsColDrilldown As AdomdMembers
-        Dim Title As String
-        Dim Xhtml As String
-
-        Xhtml = ""
-        Title = ""
-
-        LhsColDrilldown = Me.GetDrillDownElements_Row(MyRowIndex, False)
-
-        If Not LhsColDrilldown Is Nothing AndAlso LhsColDrilldown.Count > 0 Then
-
-            For Each CurrentMember As Member In LhsColDrilldown
-                Title = Title & CurrentMember.Caption & "|"
-            Next
-
-            If Not String.IsNullOrEmpty(Title) Then
-                ' Drops the trailing "|". For example, captions A and B give "A|B|", which becomes
-                ' "Rows  : A", then a line break, then "B" indented to line up under A.
-                Title = Strings.Left(Title, Len(Title) - 1)
-                Title = "Rows  : " & Title
-                Title = Replace(Title, "|", vbCrLf & "            ")
-                Xhtml = Xhtml & Title & vbCrLf
-            End If
-
-        End If
-
-        RetString = Xhtml
-
-        Return RetString
-    End Function
 
 End Class

@@ -15,7 +15,7 @@ Imports Cydalio.Olap.PivotTools
 ''' A pivot table over an ADOMD.NET cube. Its context-menu handlers change the parser cube's axes
 ''' and run the rebuilt query again.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
   Inherits PivotTable
 
   ''' <summary>

@@ -7,7 +7,7 @@ Imports Cydalio.Common
 Imports Cydalio.Common.Util
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Search Inside Column ColumnSubtotal"

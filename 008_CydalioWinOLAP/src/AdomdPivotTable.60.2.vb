@@ -101,51 +101,6 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
-    ''' <summary>
-    ''' Builds seven items in three groups divided by separators. Every item is tagged with the same
-    ''' cell, which its handler reads back.
-    ''' </summary>
-    Private Sub PrepareExceptionsMenus(ByRef MyParentMenu As ToolStripMenuItem, ByVal MyAdomdPivotCell As AdomdPivotCell)
-
-        Dim mNewMenu As ToolStripMenuItem
-
-        ' Each label shows the raw cell value, for example "Sales >= 100". A cell with no value
-        ' gives a label that ends with the operator.
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " >= " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxMoreClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " <= " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinMoreClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " > " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " < " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " = " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellEqualClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " <> " & CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellNotEqualClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
-
-        mNewMenu = New ToolStripMenuItem(MyAdomdPivotCell.MyPivotCellsMeasure.DisplayName & " ... ", Nothing, AddressOf Me.ExceptionCellCustomClicked)
-        mNewMenu.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(mNewMenu)
-
-    End Sub
 
     Private Sub ExceptionCellMaxMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
 

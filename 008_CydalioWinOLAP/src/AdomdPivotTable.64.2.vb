@@ -97,27 +97,6 @@ Partial Public Class AdomdPivotTable
         Exit Sub
 
     End Sub
-    ''' <summary>
-    ''' Finds a measure caption not yet in the cube. If "Sales % of Row Parent" exists, it tries
-    ''' "Sales % of Row Parent 1", then "... 2", and returns the first free one. If every suffix
-    ''' up to 100000 is taken, it returns the original caption unchanged.
-    ''' </summary>
-    Protected Function GetPercentToParentCaption(ByVal MyCaption As String) As String
-        Dim localIndex As Integer
-        Dim localCaption As String
-
-        localCaption = MyCaption
-        If Me.AdomdCube.Measures.Find("[Measures].[" & localCaption & "]") Is Nothing Then Return localCaption
-        'Chk
-        For localIndex = 1 To 100000
-            If Me.AdomdCube.Measures.Find("[Measures].[" & localCaption & " " & localIndex.ToString & "]") Is Nothing Then
-                Return localCaption & " " & localIndex.ToString
-            End If
-        Next
-        '
-        Return localCaption
-
-    End Function
 
     Private Sub OnPercentToParent(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim localCalculatedMember As Cydalio.Connectors.Olap.CalculatedMember

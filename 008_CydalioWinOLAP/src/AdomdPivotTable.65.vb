@@ -3,7 +3,7 @@ Imports C1.Win.C1Chart
 Imports C1.Win.C1Chart3D
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable : Inherits PivotTable
+Partial Public Class AdomdPivotTable : Inherits PivotTable
 
 
 #Region "Method Hooks"

@@ -4,7 +4,7 @@ Imports Cydalio.Solutions
 Imports Cydalio.Olap.Data
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region " Methods"
@@ -80,105 +80,6 @@ Public Class AdomdPivotTable
 
     End Sub
 
-    ''' <summary>
-    '''  This function returns a string that represents a tuple that is typically a collection of members of one or more 
-    '''  hierarchies that specifies the context for a Multi-Dimensional Expression (MDX).
-    ''' </summary>
-    ''' <param name="MyPivotAxisIndex">The pivot axis whose members form the tuple.</param>
-    ''' <returns>String.</returns>
-    Private Function GetTupleMDX(ByVal MyPivotAxisIndex As PivotAxisIndex) As String
-        Dim tupleMDX As New StringBuilder
-        ' Any exception returns whatever was appended so far, which may be a partial list.
-        Try
-            Select Case MyPivotAxisIndex
-                Case PivotAxisIndex.ColumnAxis
-                    Dim pivotGridSelectedColumnAxis As Axis = Nothing
-                    ' Cell set axis 0 is paired with pivot axis 0 for columns; the row branch
-                    ' pairs axis 1 with pivot axis 1.
-                    If mvarCellSet.Axes.Count > 0 Then
-                        pivotGridSelectedColumnAxis = mvarCellSet.Axes(0)
-                    End If
-                    If pivotGridSelectedColumnAxis Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedColumnAxis.Set Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedColumnAxis.Set.Tuples Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedColumnAxis.Set.Tuples.Count <= 0 Then
-                        Exit Select
-                    End If
-                    ' With more than one hierarchy, each position becomes a parenthesized
-                    ' tuple of member unique names, and tuples are comma-separated. Two
-                    ' positions with members [A].[x],[B].[y] and [A].[x2],[B].[y2] give
-                    ' "([A].[x],[B].[y]),([A].[x2],[B].[y2])". With a single hierarchy, the
-                    ' pivot axis's own MdxQuery is used unchanged.
-                    If CType(Me.BindingManager.PivotAxes, List(Of PivotAxis))(0).Hierarchies.Count > 1 Then
-                        For Each columnAxisPosition As Position In pivotGridSelectedColumnAxis.Positions
-                            ' A comma goes before every tuple except the first.
-                            If Not String.IsNullOrEmpty(tupleMDX.ToString) Then
-                                tupleMDX.Append(",")
-                            End If
-                            tupleMDX.Append("(")
-                            Dim columnAxisMdxQuery As String = String.Empty
-                            For Each member2ColumnAxis As Member In columnAxisPosition.Members
-                                If Not String.IsNullOrEmpty(columnAxisMdxQuery) Then
-                                    columnAxisMdxQuery = columnAxisMdxQuery & ","
-                                End If
-                                columnAxisMdxQuery = columnAxisMdxQuery & member2ColumnAxis.UniqueName
-                            Next
-                            tupleMDX.Append(columnAxisMdxQuery)
-                            tupleMDX.Append(")")
-                        Next
-                    Else
-                        tupleMDX.Append(CType(Me.BindingManager.PivotAxes, List(Of PivotAxis))(0).MdxQuery)
-                    End If
-
-                Case PivotAxisIndex.RowAxis
-                    Dim pivotGridSelectedRowAxis As Axis = Nothing
-                    If mvarCellSet.Axes.Count > 1 Then
-                        pivotGridSelectedRowAxis = mvarCellSet.Axes(1)
-                    End If
-                    If pivotGridSelectedRowAxis Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedRowAxis.Set Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedRowAxis.Set.Tuples Is Nothing Then
-                        Exit Select
-                    End If
-                    If pivotGridSelectedRowAxis.Set.Tuples.Count <= 0 Then
-                        Exit Select
-                    End If
-                    If CType(Me.BindingManager.PivotAxes, List(Of PivotAxis))(1).Hierarchies.Count > 1 Then
-                        For Each rowAxisPosition As Position In pivotGridSelectedRowAxis.Positions
-                            If Not String.IsNullOrEmpty(tupleMDX.ToString) Then
-                                tupleMDX.Append(",")
-                            End If
-                            tupleMDX.Append("(")
-                            Dim rowAxisMdxQuery As String = String.Empty
-                            For Each member2RowAxis As Member In rowAxisPosition.Members
-                                If Not String.IsNullOrEmpty(rowAxisMdxQuery) Then
-                                    rowAxisMdxQuery = rowAxisMdxQuery & ","
-                                End If
-                                rowAxisMdxQuery = rowAxisMdxQuery & member2RowAxis.UniqueName
-                            Next
-                            tupleMDX.Append(rowAxisMdxQuery)
-                            tupleMDX.Append(")")
-                        Next
-                    Else
-                        tupleMDX.Append(CType(Me.BindingManager.PivotAxes, List(Of PivotAxis))(1).MdxQuery)
-                    End If
-            End Select
-        Catch ex As Exception
-        End Try
-
-        ' An empty string is returned when the axis is missing, has no set, or has no tuples.
-        Return tupleMDX.ToString
-    End Function
 #End Region
 
 End Class

@@ -6,7 +6,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.OlapServer
 Imports Cydalio.OlapServer.Adomd
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

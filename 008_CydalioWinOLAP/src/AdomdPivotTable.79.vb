@@ -8,7 +8,7 @@ Imports Cydalio.Olap.Data
 ''' Pivot table over an ADOMD cube; the handlers below add a clicked member to a copy of the
 ''' session query on its own axis, rebuild the MDX and run it.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Event Procedures"

@@ -6,7 +6,7 @@ Imports Cydalio.Olap.Data
 ''' The pivot table shown here adds "% in Series" totals and percentage text to the grid's data
 ''' cells.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 

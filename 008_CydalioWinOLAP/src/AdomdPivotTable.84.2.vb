@@ -3,7 +3,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Olap.Adomd
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

@@ -20,7 +20,7 @@ Imports Cydalio.OLAPserver.Adomd
 ''' Adomd Pivot table control
 ''' </summary>
 ''' <remarks></remarks>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
     ''' <summary>
     ''' Handles the Min menu entry. It adds a red Min exception to the clicked cell's measure, shows

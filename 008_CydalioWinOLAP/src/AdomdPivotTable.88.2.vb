@@ -1,7 +1,7 @@
 Imports C1.Win.C1FlexGrid
 Imports Cydalio.Olap.Data
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Private methods"

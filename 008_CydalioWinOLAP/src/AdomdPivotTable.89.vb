@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' Pivot grid over ADOMD data. It turns the total and average options into parser properties
 ''' and keeps extra selected ranges and Ctrl-picked members for multi-range highlighting.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
 

@@ -37,48 +37,6 @@ Partial Public Class AdomdPivotTable
         OnPropertyChanged(Me, PivotTableEvents.DataBarsChanged, CObj(MySourceMeasure))
     End Sub
 
-    Private Sub RemoveDataBars(ByRef myPivotMeasure As PivotMeasure)
-        Dim firstCol As Integer
-        Dim firstRow As Integer
-        Dim iColCounter As Integer
-        Dim colBar As PivotDataBar
-        Dim colCell As Object
-        Dim rowBar As PivotDataBar
-        Dim iRowCounter As Integer
-        Dim rowCell As Object
-
-        firstRow = FirstDataRow
-        firstCol = FirstDataColumn
-        myPivotMeasure.DataBar.Databar.Clear()
-        myPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.None
-
-        ' This must follow the same axis rule as PrepareDatabarsSeries, or bars written into
-        ' header cell 0 would be missed here.
-        Select Case MeasuresLayout.Axis
-            Case enumAxis.Slicer, enumAxis.None, enumAxis.X
-                For iColCounter = firstCol To ColsLayout.Count - 1
-                    If ColsLayout(iColCounter).Dimension IsNot Nothing Then Continue For
-                    colCell = Me(0, iColCounter)
-                    If colCell Is Nothing Then Continue For
-                    If colCell.GetType IsNot GetType(PivotDataBar) Then Return
-                    colBar = CType(colCell, PivotDataBar)
-                    If String.Equals(colBar.PivotMeasure.UniqueName, myPivotMeasure.UniqueName) Then
-                        SetItem(0, iColCounter, Nothing)
-                    End If
-                Next
-            Case enumAxis.Y
-                For iRowCounter = firstRow To RowsLayout.Count - 1
-                    If RowsLayout(iRowCounter).Dimension IsNot Nothing Then Continue For
-                    rowCell = Me(iRowCounter, 0)
-                    If rowCell Is Nothing Then Continue For
-                    If rowCell.GetType IsNot GetType(PivotDataBar) Then Return
-                    rowBar = CType(rowCell, PivotDataBar)
-                    If String.Equals(rowBar.PivotMeasure.UniqueName, myPivotMeasure.UniqueName) Then
-                        SetItem(iRowCounter, 0, Nothing)
-                    End If
-                Next
-        End Select
-    End Sub
 
     Private Sub PrepareDatabarsSeries(ByRef MySourceMeasure As PivotMeasure)
         Dim firstCol As Integer

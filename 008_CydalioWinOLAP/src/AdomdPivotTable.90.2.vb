@@ -1,7 +1,7 @@
 Imports Cydalio.Olap.Data
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 	Inherits PivotTable
 
 	''' <summary>

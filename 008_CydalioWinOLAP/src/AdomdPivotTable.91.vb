@@ -9,7 +9,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.Win.OLAP.Win
 Imports Cydalio.Win.OLAP.Win.Classes
 Imports Cydalio.Win.Controls
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
 

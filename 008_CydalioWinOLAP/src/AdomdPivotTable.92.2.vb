@@ -3,7 +3,7 @@ Imports Cydalio.Olap.Data
 Imports Microsoft.AnalysisServices.AdomdClient
 Imports C1.Win.C1FlexGrid
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>

@@ -4,7 +4,7 @@ Imports Cydalio.Olap.Data
 ''' Pivot table over an ADOMD.NET cube that locates members in the header cells and looks up a
 ''' member's ancestors or parents.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
   Inherits Cydalio.Win.OLAP.PivotTable
 
   ''' <summary>

@@ -9,7 +9,7 @@ Imports Microsoft.AnalysisServices.AdomdClient
 ''' Pivot table over ADOMD cube definitions. It overrides the show and remove handlers so that
 ''' each layout in mvarLayouts has its fields rebuilt for the chosen PivotShowMode.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Overridable Methods"

@@ -99,33 +99,7 @@ Partial Public Class AdomdPivotTable
         End If
     End Sub 'SetCalculatedCellValue
 
-    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
-    Private Sub RecalculateRowsRange()
-        Dim numRows As Integer
-        numRows = Me.FirstDataRow
-        If Me.Rows.Count <= numRows Then Exit Sub
-        For r As Integer = numRows To Me.Rows.Count - 1
-            If Me.Rows(r).UserData Is Nothing Then Continue For
-            ' The exact type must match, so a subclass of CalculatedRowCol held as UserData is
-            ' skipped.
-            If Me.Rows(r).UserData.GetType Is GetType(Cydalio.Win.OLAP.CalculatedRowCol) Then
-                SetCalculatedRowCol(DirectCast(Me.Rows(r).UserData, CalculatedRowCol), r)
-            End If
-        Next
-    End Sub 'RecalculateRowsRange
 
-    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
-    Private Sub RecalculateColsRange()
-        Dim numCols As Integer
-        numCols = Me.FirstDataCol
-        If Me.Cols.Count <= numCols Then Exit Sub
-        For c As Integer = numCols To Me.Cols.Count - 1
-            If Me.Cols(c).UserData Is Nothing Then Continue For
-            If Me.Cols(c).UserData.GetType Is GetType(Cydalio.Win.OLAP.CalculatedRowCol) Then
-                SetCalculatedRowCol(DirectCast(Me.Cols(c).UserData, CalculatedRowCol), c)
-            End If
-        Next
-    End Sub 'RecalculateColsRange
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
     Public Function GetPivotMembers(ByVal MyPivotAxisIndex As Cydalio.Olap.Data.PivotAxisIndex) As Cydalio.Olap.Data.PivotMembers
@@ -169,34 +143,5 @@ Partial Public Class AdomdPivotTable
         Return members
     End Function
 
-    <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
-    Protected Overridable Sub ExecuteAsPivotAndSnapShot()
-
-        ' A missing report, name, connection, cube or measure set exits without any change or
-        ' error.
-        If Me.Report Is Nothing Then Exit Sub
-        If String.IsNullOrEmpty(Me.Report.Name) Then Exit Sub
-        Dim pvt As Cydalio.Olap.Data.PivotData
-        Dim changed As Boolean
-        Try
-            If Me.Connection Is Nothing Then Exit Sub
-            If Me.Cube Is Nothing Then Exit Sub
-            If Me.Cube.Measures Is Nothing Then Exit Sub
-            If Me.Cube.Measures.Count <= 0 Then Exit Sub
-            pvt = New Cydalio.Olap.Data.PivotData(Me.Cube, Me.Report.Name, False)
-            changed = False
-            changed = pvt.PivotAxes.Count > 0
-            changed = changed AndAlso Not String.IsNullOrEmpty(pvt.CubeName)
-            changed = changed AndAlso Not String.IsNullOrEmpty(pvt.Query)
-            ' The new layout is taken only if it has at least one axis, a cube name and a query.
-            ' Initialize runs only after the new PivotData is assigned.
-            If changed Then
-                Me.mvarPivotData = pvt
-                Me.Initialize()
-            End If
-        Catch ex As Exception
-        End Try
-
-    End Sub 'ExecuteAsPivotAndSnapShot
 
 End Class 'AdomdPivotTable

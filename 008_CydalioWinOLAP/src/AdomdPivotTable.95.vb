@@ -5,7 +5,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Member Methods"

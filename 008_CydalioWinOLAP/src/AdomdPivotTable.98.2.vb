@@ -8,7 +8,7 @@ Imports Cydalio.Common
 
 #End Region
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Olap Functions"

@@ -1,7 +1,7 @@
 Imports Cydalio.Olap.Data
 Imports Microsoft.AnalysisServices.AdomdClient
 
-Public Class AdomdPivotTable : Inherits PivotTable
+Partial Public Class AdomdPivotTable : Inherits PivotTable
 
     ''' <summary>
     ''' Builds a SmartTable from mvarCellSet with axis 0 laid out across the columns and axis 1

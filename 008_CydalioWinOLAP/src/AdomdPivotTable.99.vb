@@ -11,7 +11,7 @@ Imports Cydalio.Olap.Pivot
 Imports Cydalio.Common
 Imports Cydalio.OlapServer.Adomd
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 #Region "Remove Percent in Series"

@@ -4,7 +4,7 @@ Imports Cydalio.OlapParser
 Imports Microsoft.AnalysisServices.AdomdClient
 
 
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 	Inherits PivotTable
 
 	''' <summary>
@@ -115,74 +115,7 @@ Public Class AdomdPivotTable
 
 #Region " Get Static Measure "
 
-	''' <summary>
-	''' Overloads method GetStaticMeasure to get static measure from static cell
-	''' </summary>
-	''' <param name="MyMember">Static Cell</param>
-	''' <returns>Member LN string</returns>
-	Private Function GetStaticMeasure(ByRef MyMember As StaticCell) As String
-		Dim mem As StaticMember
-		Dim retstr As String
 
-		retstr = ""
-
-		If MyMember Is Nothing Then Return String.Empty
-		If MyMember.mps Is Nothing Then Return String.Empty
-
-		If OlapData Is Nothing Then Return String.Empty
-		If OlapData.Measures Is Nothing Then Return String.Empty
-		' This guard must stay before the Measures(0) access on the next line.
-		If OlapData.Measures.Count <= 0 Then Return String.Empty
-		' With exactly one measure, every static cell belongs to it, so the cell's members are
-		' not checked.
-		If OlapData.Measures.Count = 1 Then Return OlapData.Measures(0).LN
-
-		' The first member in mps whose UN is a key in Measures decides the result; later
-		' matches are ignored.
-		For Each mem In MyMember.mps
-			If OlapData.Measures.Item(mem.UN) IsNot Nothing Then
-				retstr = OlapData.Measures.Item(mem.UN).LN
-				Exit For
-			End If
-		Next
-
-		' No match and a match with an empty LN both return String.Empty.
-		If retstr = "" Then
-			Return String.Empty
-		Else
-			Return retstr
-		End If
-	End Function
-
-	''' <summary>
-	''' Get static pivot measure from static cell object
-	''' </summary>
-	Private Function GetStaticPivotMeasure(ByRef MyMember As StaticCell) As PivotMeasure
-		Dim mem As StaticMember
-		Dim retmea As PivotMeasure = Nothing
-
-		If MyMember Is Nothing Then Return Nothing
-		If MyMember.mps Is Nothing Then Return Nothing
-
-		If OlapData Is Nothing Then Return Nothing
-		If OlapData.Measures Is Nothing Then Return Nothing
-		If OlapData.Measures.Count <= 0 Then Return Nothing
-		' Mirrors GetStaticMeasure but returns the measure itself; Nothing means no member of
-		' the cell matched.
-		If OlapData.Measures.Count = 1 Then Return OlapData.Measures(0)
-
-		For Each mem In MyMember.mps
-			If OlapData.Measures.Item(mem.UN) IsNot Nothing Then
-				retmea = OlapData.Measures.Item(mem.UN)
-				Exit For
-			End If
-		Next
-
-		If retmea Is Nothing Then
-			Return Nothing
-		End If
-		Return retmea
-	End Function
 
 #End Region
 

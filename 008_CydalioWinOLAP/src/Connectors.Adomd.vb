@@ -9,7 +9,7 @@ Imports Microsoft.AnalysisServices
 ''' Pivot table backed by an ADOMD.NET cell set. This region adds member search for a single
 ''' hierarchy.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
 

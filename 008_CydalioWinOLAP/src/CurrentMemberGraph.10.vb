@@ -5,7 +5,7 @@ Imports Cydalio.BIAnalysis.Data
 Imports Cydalio.BIAnalysis.RankStability
 Imports Cydalio.Common
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
     ''' <summary>

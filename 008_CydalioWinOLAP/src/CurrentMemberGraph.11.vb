@@ -2,7 +2,7 @@ Imports C1.Win.C1Chart
 Imports Cydalio.BIAnalysis.RankStability
 Imports Cydalio.Olap.Data
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
     ''' <summary>

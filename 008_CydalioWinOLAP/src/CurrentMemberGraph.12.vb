@@ -4,7 +4,7 @@ Imports Cydalio.Common.Analysis
 ''' Line chart of the running total of segment values, with alarm zones that depend on the
 ''' segmentation type.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
     ''' <summary>

@@ -4,7 +4,7 @@ Imports Cydalio.Solutions
 Imports Cydalio.Common
 Imports Cydalio.Common.Graph
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits Cydalio.Win.OLAP.PivotGraph
 
     ''' <summary>
@@ -93,56 +93,8 @@ Public Class CurrentMemberGraph
 
 #Region "Mouse Move "
 
-    Private Sub OnMouseMoveTrendRank(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If sender Is Nothing Then Return
-
-        Dim aChartControl As C1Chart
-        Dim hti As HitTestInfo
 
 
-        ' Only Nothing is screened, so any sender that is not a C1Chart makes CType throw.
-        aChartControl = CType(sender, C1Chart)
-        ' get hit test info from chart control
-        hti = aChartControl.HitTest(e.X, e.Y)
-
-        If Not hti Is Nothing Then
-
-        End If
-
-    End Sub
-
-    Private Sub OnMouseMoveRankTrend(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If sender Is Nothing Then Return
-
-        Dim aChartControl As C1Chart
-        Dim hti As HitTestInfo
-
-
-        aChartControl = CType(sender, C1Chart)
-        ' get hit test info from chart control
-        hti = aChartControl.HitTest(e.X, e.Y)
-
-        If Not hti Is Nothing Then
-
-        End If
-
-    End Sub
-
-    Private Sub OnMouseMoveTrendValues(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If sender Is Nothing Then Return
-
-        Dim aChartControl As C1Chart
-        Dim hti As HitTestInfo
-
-        aChartControl = CType(sender, C1Chart)
-        ' get hit test info from chart control
-        hti = aChartControl.HitTest(e.X, e.Y)
-
-        If Not hti Is Nothing Then
-
-        End If
-
-    End Sub
 
 #End Region
 

@@ -8,7 +8,7 @@ Imports Cydalio.Common.Analysis
 ''' Shared helpers that take an Object argument and read one member of a segmentation simulation,
 ''' summary or color generator.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
     ''' <summary>

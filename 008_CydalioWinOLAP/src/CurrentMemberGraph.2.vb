@@ -10,7 +10,7 @@ Imports Cydalio.Olap.Data
 ''' Charts one member's time series from its ListOfMembers, one point per time member, either as
 ''' actual values alone or as actual and trend values.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 #Region "Build Graph"

@@ -2,7 +2,7 @@ Imports Cydalio.BIAnalysis.RankStability
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Olap.Data
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
     'Our first child class implementation for CurrentMember. Have DataLabels as the Time Dimension Periods while

@@ -3,7 +3,7 @@ Imports Cydalio.BIAnalysis.RankStability
 ''' <summary>
 ''' Graph for a specific Member of the cube.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 #Region "Private Method"

@@ -7,7 +7,7 @@ Imports Cydalio.BIAnalysis
 Imports Cydalio.OlapServer
 Imports Cydalio.Win.Controls
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 #Region "Current Member Options"

@@ -9,7 +9,7 @@ Imports Cydalio.Connectors.Olap
 Imports Cydalio.OlapServer
 
 
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
     ''' <summary>
     ''' Plots each segment's percentage of the summary total, together with the running

@@ -9,7 +9,7 @@ Imports Cydalio.Olap.Data
 ''' Draws the rank history of one member across its time members, reusing the chart set-up of
 ''' PivotGraph.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 #Region "Initialise Methods"

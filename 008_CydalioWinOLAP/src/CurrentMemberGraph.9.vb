@@ -23,7 +23,7 @@ Imports C1.Win.C1Chart
 ''' Chart that shows, while the pointer is over a data point, a tooltip for the current ranked
 ''' member with its rank for the period under the pointer.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 #Region "Private Methods"

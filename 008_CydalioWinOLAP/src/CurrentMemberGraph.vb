@@ -21,7 +21,7 @@ Imports Cydalio.OlapServer.Adomd
 ''' This chart shows one member of a rank/trend table, or the segments or Pareto data of a
 ''' segmentation control. It titles its SmartPanel host.
 ''' </summary>
-Public Class CurrentMemberGraph
+Partial Public Class CurrentMemberGraph
     Inherits PivotGraph
 
 

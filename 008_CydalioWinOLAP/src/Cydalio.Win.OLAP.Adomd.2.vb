@@ -1,4 +1,4 @@
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 	Inherits Cydalio.Win.OLAP.PivotTable
 
 	' ====================================================================================================

@@ -9,7 +9,7 @@ Imports C1.Win.C1FlexGrid
 ''' <summary>
 ''' Pivot grid that draws indicator images in data cells of an ADOMD.NET-backed pivot.
 ''' </summary>
-Public Class AdomdPivotTable
+Partial Public Class AdomdPivotTable
 
     Inherits PivotTable
 
