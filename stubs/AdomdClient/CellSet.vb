@@ -130,12 +130,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Return mCube.Updated
             End Get
         End Property
-
-        Public ReadOnly Property LastSchemaUpdate As Date
-            Get
-                Return mCube.Updated
-            End Get
-        End Property
     End Class
 
     Public NotInheritable Class CellCollection
@@ -164,12 +158,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Default Public ReadOnly Property Item(index1 As Integer, index2 As Integer) As Cell
             Get
                 Return mCells(mCellSet.Ordinal({index1, index2}))
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(indexes() As Integer) As Cell
-            Get
-                Return mCells(mCellSet.Ordinal(indexes))
             End Get
         End Property
 
@@ -279,7 +267,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Dim sameParent = i > 0 AndAlso tuples(i - 1)(j).ParentMember Is m.ParentMember
                     members(j) = m.OnPosition(drilled, sameParent)
                 Next
-                list.Add(New Tuple(i, members))
+                list.Add(New Tuple(members))
             Next
             mSet = New [Set](hierarchies, list)
         End Sub
@@ -339,19 +327,11 @@ Namespace Microsoft.AnalysisServices.AdomdClient
     End Class
 
     Public NotInheritable Class Tuple
-        Private ReadOnly mOrdinal As Integer
         Private ReadOnly mMembers As Member()
 
-        Friend Sub New(ordinal As Integer, members As Member())
-            mOrdinal = ordinal
+        Friend Sub New(members As Member())
             mMembers = members
         End Sub
-
-        Public ReadOnly Property TupleOrdinal As Integer
-            Get
-                Return mOrdinal
-            End Get
-        End Property
 
         Public ReadOnly Property Members As MemberCollection
             Get
@@ -366,12 +346,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend Sub New(tuple As Tuple)
             mTuple = tuple
         End Sub
-
-        Public ReadOnly Property Ordinal As Integer
-            Get
-                Return mTuple.TupleOrdinal
-            End Get
-        End Property
 
         Public ReadOnly Property Members As MemberCollection
             Get

@@ -66,11 +66,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Public Sub New()
         End Sub
 
-        Public Sub New(parameterName As String, value As Object)
-            Me.ParameterName = parameterName
-            Me.Value = value
-        End Sub
-
         Public Property ParameterName As String = ""
         Public Property Value As Object
     End Class
@@ -81,10 +76,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Public Overloads Function Add(parameter As AdomdParameter) As AdomdParameter
             MyBase.Add(parameter)
             Return parameter
-        End Function
-
-        Public Overloads Function Add(parameterName As String, value As Object) As AdomdParameter
-            Return Add(New AdomdParameter(parameterName, value))
         End Function
     End Class
 
@@ -130,10 +121,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private mSessionID As String = ""
 
         Public Sub New()
-        End Sub
-
-        Public Sub New(connectionString As String)
-            mConnectionString = connectionString
         End Sub
 
         ''' <summary>A new, closed connection with the same connection string.</summary>
@@ -321,10 +308,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return New AdomdDataReader(MdxQuery.Flatten(ExecuteCellSet()))
         End Function
 
-        Public Function ExecuteReader(behavior As CommandBehavior) As AdomdDataReader
-            Return ExecuteReader()
-        End Function
-
         ''' <summary>Queries run to their end before they return; nothing is left to cancel.</summary>
         Public Sub Cancel()
         End Sub
@@ -369,18 +352,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             If mClosed Then Throw New InvalidOperationException("The reader is closed.")
             mRow += 1
             Return mRow < mTable.Rows.Count
-        End Function
-
-        Public Function GetName(ordinal As Integer) As String
-            Return mTable.Columns(ordinal).ColumnName
-        End Function
-
-        Public Function GetValue(ordinal As Integer) As Object
-            Return Item(ordinal)
-        End Function
-
-        Public Function IsDBNull(ordinal As Integer) As Boolean
-            Return Convert.IsDBNull(Item(ordinal))
         End Function
 
         ''' <summary>One row a column: ColumnName, ColumnOrdinal and DataType.</summary>

@@ -49,10 +49,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Return Nothing
         End Function
 
-        Public Sub CopyTo(array As T(), index As Integer)
-            List.CopyTo(array, index)
-        End Sub
-
         Public Function GetEnumerator() As Enumerator
             Return New Enumerator(List)
         End Function

@@ -320,8 +320,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         ''' column for each column position named by its members' unique names.</summary>
         Friend Shared Function Flatten(cells As CellSet) As DataTable
             Dim table As New DataTable("Result")
-            Dim columns = If(cells.Axes.Count > 0, cells.Axes(0).Set.Tuples.List, New List(Of Tuple) From {New Tuple(0, New Member() {})})
-            Dim rows = If(cells.Axes.Count > 1, cells.Axes(1).Set.Tuples.List, New List(Of Tuple) From {New Tuple(0, New Member() {})})
+            Dim columns = If(cells.Axes.Count > 0, cells.Axes(0).Set.Tuples.List, New List(Of Tuple) From {New Tuple(New Member() {})})
+            Dim rows = If(cells.Axes.Count > 1, cells.Axes(1).Set.Tuples.List, New List(Of Tuple) From {New Tuple(New Member() {})})
             Dim rowHierarchies = If(cells.Axes.Count > 1, cells.Axes(1).Set.Hierarchies.List, New List(Of Hierarchy))
             For Each h In rowHierarchies
                 table.Columns.Add(h.UniqueName & ".[MEMBER_CAPTION]", GetType(String))

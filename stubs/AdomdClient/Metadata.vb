@@ -95,12 +95,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
-        Public ReadOnly Property Type As Type
-            Get
-                Return If(mValue Is Nothing, GetType(Object), mValue.GetType())
-            End Get
-        End Property
-
         ''' <summary>Builds a schema row from name, value, name, value...</summary>
         Friend Shared Function Row(ParamArray nameValues() As Object) As PropertyCollection
             Dim items As New List(Of [Property])
@@ -231,12 +225,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend Kind As DimensionTypeEnum
         Friend ReadOnly HierarchyList As New List(Of Hierarchy)
 
-        Public ReadOnly Property ParentCube As CubeDef
-            Get
-                Return Cube
-            End Get
-        End Property
-
         Public ReadOnly Property DimensionType As DimensionTypeEnum
             Get
                 Return Kind
@@ -250,12 +238,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         End Property
 
         Public ReadOnly Property LastProcessed As Date
-            Get
-                Return Cube.Updated
-            End Get
-        End Property
-
-        Public ReadOnly Property LastUpdated As Date
             Get
                 Return Cube.Updated
             End Get
@@ -427,12 +409,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
 
         Friend Level As Level
 
-        Public ReadOnly Property ParentLevel As Level
-            Get
-                Return Level
-            End Get
-        End Property
-
         Friend Overrides Function SchemaRow() As PropertyCollection
             Dim hierarchy = Level.Hierarchy
             Return [Property].Row("CUBE_NAME", hierarchy.Dimension.Cube.Name, "DIMENSION_UNIQUE_NAME", hierarchy.Dimension.UniqueName,
@@ -488,12 +464,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             mPropertyValue = If(propertyValue, "")
         End Sub
 
-        Public ReadOnly Property PropertyName As String
-            Get
-                Return mPropertyName
-            End Get
-        End Property
-
         Public Property FilterType As MemberFilterType
             Get
                 Return mFilterType
@@ -501,12 +471,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             Set(value As MemberFilterType)
                 mFilterType = value
             End Set
-        End Property
-
-        Public ReadOnly Property PropertyValue As String
-            Get
-                Return mPropertyValue
-            End Get
         End Property
 
         Friend Function Accepts(m As Member) As Boolean
@@ -608,10 +572,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
-        Public Function GetChildren() As MemberCollection
-            Return New MemberCollection(Kids)
-        End Function
-
         Public Function GetChildren(start As Long, count As Long) As MemberCollection
             Return Page(Kids, start, count, Nothing)
         End Function
@@ -695,12 +655,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend Format As String = ""
         Friend Folder As String = ""
 
-        Public ReadOnly Property ParentCube As CubeDef
-            Get
-                Return Cube
-            End Get
-        End Property
-
         Public ReadOnly Property DisplayFolder As String
             Get
                 Return Folder
@@ -761,12 +715,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend Cube As CubeDef
         Friend Text As String
         Friend Folder As String = ""
-
-        Public ReadOnly Property ParentCube As CubeDef
-            Get
-                Return Cube
-            End Get
-        End Property
 
         Public ReadOnly Property Expression As String
             Get
