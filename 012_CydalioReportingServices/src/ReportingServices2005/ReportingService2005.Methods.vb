@@ -11,6 +11,12 @@ Namespace ReportingServices2005
 
         Private Const Ns As String = "http://schemas.microsoft.com/sqlserver/2005/06/30/reporting/reportingservices"
 
+        ''' <summary>
+        ''' Sent with the calls that change the catalog; while it names a batch (CreateBatch), the
+        ''' server queues those calls until ExecuteBatch.
+        ''' </summary>
+        Public BatchHeaderValue As BatchHeader
+
         ''' <summary>True when url names a service on this machine above the reserved ports.</summary>
         Private Function IsLocalFileSystemWebService(ByVal url As String) As Boolean
             If String.IsNullOrEmpty(url) Then Return False
@@ -18,6 +24,7 @@ Namespace ReportingServices2005
             Return wsUri.Port >= 1024 AndAlso String.Compare(wsUri.Host, "localHost", StringComparison.OrdinalIgnoreCase) = 0
         End Function
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CancelBatch", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CancelBatch()
             Me.Invoke("CancelBatch", New Object() {})
@@ -34,6 +41,7 @@ Namespace ReportingServices2005
 
         Public Event CancelBatchCompleted As CancelBatchCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CancelJob", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CancelJob(ByVal JobID As String) As <XmlElement("Result")> Boolean
             Return CType(Me.Invoke("CancelJob", New Object() {JobID})(0), Boolean)
@@ -50,6 +58,7 @@ Namespace ReportingServices2005
 
         Public Event CancelJobCompleted As CancelJobCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateBatch", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateBatch() As <XmlElement("BatchID")> String
             Return CType(Me.Invoke("CreateBatch", New Object() {})(0), String)
@@ -66,6 +75,7 @@ Namespace ReportingServices2005
 
         Public Event CreateBatchCompleted As CreateBatchCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateDataDrivenSubscription", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateDataDrivenSubscription(ByVal Report As String, ByVal ExtensionSettings As ExtensionSettings, ByVal DataRetrievalPlan As DataRetrievalPlan, ByVal Description As String, ByVal EventType As String, ByVal MatchData As String, ByVal Parameters As ParameterValueOrFieldReference()) As <XmlElement("SubscriptionID")> String
             Return CType(Me.Invoke("CreateDataDrivenSubscription", New Object() {Report, ExtensionSettings, DataRetrievalPlan, Description, EventType, MatchData, Parameters})(0), String)
@@ -82,6 +92,7 @@ Namespace ReportingServices2005
 
         Public Event CreateDataDrivenSubscriptionCompleted As CreateDataDrivenSubscriptionCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateDataSource", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CreateDataSource(ByVal DataSource As String, ByVal Parent As String, ByVal Overwrite As Boolean, ByVal Definition As DataSourceDefinition, ByVal Properties As [Property]())
             Me.Invoke("CreateDataSource", New Object() {DataSource, Parent, Overwrite, Definition, Properties})
@@ -98,6 +109,7 @@ Namespace ReportingServices2005
 
         Public Event CreateDataSourceCompleted As CreateDataSourceCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateFolder", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CreateFolder(ByVal Folder As String, ByVal Parent As String, ByVal Properties As [Property]())
             Me.Invoke("CreateFolder", New Object() {Folder, Parent, Properties})
@@ -114,6 +126,7 @@ Namespace ReportingServices2005
 
         Public Event CreateFolderCompleted As CreateFolderCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateLinkedReport", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CreateLinkedReport(ByVal Report As String, ByVal Parent As String, ByVal Link As String, ByVal Properties As [Property]())
             Me.Invoke("CreateLinkedReport", New Object() {Report, Parent, Link, Properties})
@@ -130,6 +143,7 @@ Namespace ReportingServices2005
 
         Public Event CreateLinkedReportCompleted As CreateLinkedReportCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateReport", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateReport(ByVal Report As String, ByVal Parent As String, ByVal Overwrite As Boolean, ByVal Definition As Byte(), ByVal Properties As [Property]()) As <XmlArray("Warnings")> Warning()
             Return CType(Me.Invoke("CreateReport", New Object() {Report, Parent, Overwrite, Definition, Properties})(0), Warning())
@@ -146,6 +160,7 @@ Namespace ReportingServices2005
 
         Public Event CreateReportCompleted As CreateReportCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateReportHistorySnapshot", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateReportHistorySnapshot(ByVal Report As String) As <XmlElement("HistoryID")> String
             Return CType(Me.Invoke("CreateReportHistorySnapshot", New Object() {Report})(0), String)
@@ -162,6 +177,7 @@ Namespace ReportingServices2005
 
         Public Event CreateReportHistorySnapshotCompleted As CreateReportHistorySnapshotCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateResource", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CreateResource(ByVal Resource As String, ByVal Parent As String, ByVal Overwrite As Boolean, ByVal Contents As Byte(), ByVal MimeType As String, ByVal Properties As [Property]())
             Me.Invoke("CreateResource", New Object() {Resource, Parent, Overwrite, Contents, MimeType, Properties})
@@ -178,6 +194,7 @@ Namespace ReportingServices2005
 
         Public Event CreateResourceCompleted As CreateResourceCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateRole", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub CreateRole(ByVal Name As String, ByVal Description As String, ByVal Tasks As Task())
             Me.Invoke("CreateRole", New Object() {Name, Description, Tasks})
@@ -194,6 +211,7 @@ Namespace ReportingServices2005
 
         Public Event CreateRoleCompleted As CreateRoleCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateSchedule", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateSchedule(ByVal Name As String, ByVal ScheduleDefinition As ScheduleDefinition) As <XmlElement("ScheduleID")> String
             Return CType(Me.Invoke("CreateSchedule", New Object() {Name, ScheduleDefinition})(0), String)
@@ -210,6 +228,7 @@ Namespace ReportingServices2005
 
         Public Event CreateScheduleCompleted As CreateScheduleCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/CreateSubscription", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function CreateSubscription(ByVal Report As String, ByVal ExtensionSettings As ExtensionSettings, ByVal Description As String, ByVal EventType As String, ByVal MatchData As String, ByVal Parameters As ParameterValue()) As <XmlElement("SubscriptionID")> String
             Return CType(Me.Invoke("CreateSubscription", New Object() {Report, ExtensionSettings, Description, EventType, MatchData, Parameters})(0), String)
@@ -226,6 +245,7 @@ Namespace ReportingServices2005
 
         Public Event CreateSubscriptionCompleted As CreateSubscriptionCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DeleteItem", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DeleteItem(ByVal Item As String)
             Me.Invoke("DeleteItem", New Object() {Item})
@@ -242,6 +262,7 @@ Namespace ReportingServices2005
 
         Public Event DeleteItemCompleted As DeleteItemCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DeleteReportHistorySnapshot", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DeleteReportHistorySnapshot(ByVal Report As String, ByVal HistoryID As String)
             Me.Invoke("DeleteReportHistorySnapshot", New Object() {Report, HistoryID})
@@ -258,6 +279,7 @@ Namespace ReportingServices2005
 
         Public Event DeleteReportHistorySnapshotCompleted As DeleteReportHistorySnapshotCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DeleteRole", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DeleteRole(ByVal Name As String)
             Me.Invoke("DeleteRole", New Object() {Name})
@@ -274,6 +296,7 @@ Namespace ReportingServices2005
 
         Public Event DeleteRoleCompleted As DeleteRoleCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DeleteSchedule", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DeleteSchedule(ByVal ScheduleID As String)
             Me.Invoke("DeleteSchedule", New Object() {ScheduleID})
@@ -290,6 +313,7 @@ Namespace ReportingServices2005
 
         Public Event DeleteScheduleCompleted As DeleteScheduleCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DeleteSubscription", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DeleteSubscription(ByVal SubscriptionID As String)
             Me.Invoke("DeleteSubscription", New Object() {SubscriptionID})
@@ -306,6 +330,7 @@ Namespace ReportingServices2005
 
         Public Event DeleteSubscriptionCompleted As DeleteSubscriptionCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/DisableDataSource", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub DisableDataSource(ByVal DataSource As String)
             Me.Invoke("DisableDataSource", New Object() {DataSource})
@@ -322,6 +347,7 @@ Namespace ReportingServices2005
 
         Public Event DisableDataSourceCompleted As DisableDataSourceCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/EnableDataSource", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub EnableDataSource(ByVal DataSource As String)
             Me.Invoke("EnableDataSource", New Object() {DataSource})
@@ -338,6 +364,7 @@ Namespace ReportingServices2005
 
         Public Event EnableDataSourceCompleted As EnableDataSourceCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/ExecuteBatch", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub ExecuteBatch()
             Me.Invoke("ExecuteBatch", New Object() {})
@@ -370,6 +397,7 @@ Namespace ReportingServices2005
 
         Public Event FindItemsCompleted As FindItemsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/FireEvent", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub FireEvent(ByVal EventType As String, ByVal EventData As String)
             Me.Invoke("FireEvent", New Object() {EventType, EventData})
@@ -386,6 +414,7 @@ Namespace ReportingServices2005
 
         Public Event FireEventCompleted As FireEventCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/FlushCache", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub FlushCache(ByVal Report As String)
             Me.Invoke("FlushCache", New Object() {Report})
@@ -765,6 +794,7 @@ Namespace ReportingServices2005
 
         Public Event GetSystemPropertiesCompleted As GetSystemPropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/InheritParentSecurity", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub InheritParentSecurity(ByVal Item As String)
             Me.Invoke("InheritParentSecurity", New Object() {Item})
@@ -989,6 +1019,7 @@ Namespace ReportingServices2005
 
         Public Event ListTasksCompleted As ListTasksCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/MoveItem", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub MoveItem(ByVal Item As String, ByVal Target As String)
             Me.Invoke("MoveItem", New Object() {Item, Target})
@@ -1005,6 +1036,7 @@ Namespace ReportingServices2005
 
         Public Event MoveItemCompleted As MoveItemCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/PauseSchedule", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub PauseSchedule(ByVal ScheduleID As String)
             Me.Invoke("PauseSchedule", New Object() {ScheduleID})
@@ -1037,6 +1069,7 @@ Namespace ReportingServices2005
 
         Public Event PrepareQueryCompleted As PrepareQueryCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/ResumeSchedule", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub ResumeSchedule(ByVal ScheduleID As String)
             Me.Invoke("ResumeSchedule", New Object() {ScheduleID})
@@ -1053,6 +1086,7 @@ Namespace ReportingServices2005
 
         Public Event ResumeScheduleCompleted As ResumeScheduleCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetCacheOptions", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetCacheOptions(ByVal Report As String, ByVal CacheReport As Boolean, ByVal Item As ExpirationDefinition)
             Me.Invoke("SetCacheOptions", New Object() {Report, CacheReport, Item})
@@ -1069,6 +1103,7 @@ Namespace ReportingServices2005
 
         Public Event SetCacheOptionsCompleted As SetCacheOptionsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetDataDrivenSubscriptionProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetDataDrivenSubscriptionProperties(ByVal DataDrivenSubscriptionID As String, ByVal ExtensionSettings As ExtensionSettings, ByVal DataRetrievalPlan As DataRetrievalPlan, ByVal Description As String, ByVal EventType As String, ByVal MatchData As String, ByVal Parameters As ParameterValueOrFieldReference())
             Me.Invoke("SetDataDrivenSubscriptionProperties", New Object() {DataDrivenSubscriptionID, ExtensionSettings, DataRetrievalPlan, Description, EventType, MatchData, Parameters})
@@ -1085,6 +1120,7 @@ Namespace ReportingServices2005
 
         Public Event SetDataDrivenSubscriptionPropertiesCompleted As SetDataDrivenSubscriptionPropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetDataSourceContents", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetDataSourceContents(ByVal DataSource As String, ByVal Definition As DataSourceDefinition)
             Me.Invoke("SetDataSourceContents", New Object() {DataSource, Definition})
@@ -1101,6 +1137,7 @@ Namespace ReportingServices2005
 
         Public Event SetDataSourceContentsCompleted As SetDataSourceContentsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetExecutionOptions", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetExecutionOptions(ByVal Report As String, ByVal ExecutionSetting As ExecutionSettingEnum, ByVal Item As ScheduleDefinitionOrReference)
             Me.Invoke("SetExecutionOptions", New Object() {Report, ExecutionSetting, Item})
@@ -1117,6 +1154,7 @@ Namespace ReportingServices2005
 
         Public Event SetExecutionOptionsCompleted As SetExecutionOptionsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetItemDataSources", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetItemDataSources(ByVal Item As String, ByVal DataSources As DataSource())
             Me.Invoke("SetItemDataSources", New Object() {Item, DataSources})
@@ -1133,6 +1171,7 @@ Namespace ReportingServices2005
 
         Public Event SetItemDataSourcesCompleted As SetItemDataSourcesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetPolicies", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetPolicies(ByVal Item As String, ByVal Policies As Policy())
             Me.Invoke("SetPolicies", New Object() {Item, Policies})
@@ -1149,6 +1188,7 @@ Namespace ReportingServices2005
 
         Public Event SetPoliciesCompleted As SetPoliciesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetProperties(ByVal Item As String, ByVal Properties As [Property]())
             Me.Invoke("SetProperties", New Object() {Item, Properties})
@@ -1165,6 +1205,7 @@ Namespace ReportingServices2005
 
         Public Event SetPropertiesCompleted As SetPropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetReportDefinition", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Function SetReportDefinition(ByVal Report As String, ByVal Definition As Byte()) As <XmlArray("Warnings")> Warning()
             Return CType(Me.Invoke("SetReportDefinition", New Object() {Report, Definition})(0), Warning())
@@ -1181,6 +1222,7 @@ Namespace ReportingServices2005
 
         Public Event SetReportDefinitionCompleted As SetReportDefinitionCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetReportHistoryLimit", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetReportHistoryLimit(ByVal Report As String, ByVal UseSystem As Boolean, ByVal HistoryLimit As Integer)
             Me.Invoke("SetReportHistoryLimit", New Object() {Report, UseSystem, HistoryLimit})
@@ -1197,6 +1239,7 @@ Namespace ReportingServices2005
 
         Public Event SetReportHistoryLimitCompleted As SetReportHistoryLimitCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetReportHistoryOptions", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetReportHistoryOptions(ByVal Report As String, ByVal EnableManualSnapshotCreation As Boolean, ByVal KeepExecutionSnapshots As Boolean, ByVal Item As ScheduleDefinitionOrReference)
             Me.Invoke("SetReportHistoryOptions", New Object() {Report, EnableManualSnapshotCreation, KeepExecutionSnapshots, Item})
@@ -1213,6 +1256,7 @@ Namespace ReportingServices2005
 
         Public Event SetReportHistoryOptionsCompleted As SetReportHistoryOptionsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetReportLink", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetReportLink(ByVal Report As String, ByVal Link As String)
             Me.Invoke("SetReportLink", New Object() {Report, Link})
@@ -1229,6 +1273,7 @@ Namespace ReportingServices2005
 
         Public Event SetReportLinkCompleted As SetReportLinkCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetReportParameters", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetReportParameters(ByVal Report As String, ByVal Parameters As ReportParameter())
             Me.Invoke("SetReportParameters", New Object() {Report, Parameters})
@@ -1245,6 +1290,7 @@ Namespace ReportingServices2005
 
         Public Event SetReportParametersCompleted As SetReportParametersCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetResourceContents", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetResourceContents(ByVal Resource As String, ByVal Contents As Byte(), ByVal MimeType As String)
             Me.Invoke("SetResourceContents", New Object() {Resource, Contents, MimeType})
@@ -1261,6 +1307,7 @@ Namespace ReportingServices2005
 
         Public Event SetResourceContentsCompleted As SetResourceContentsCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetRoleProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetRoleProperties(ByVal Name As String, ByVal Description As String, ByVal Tasks As Task())
             Me.Invoke("SetRoleProperties", New Object() {Name, Description, Tasks})
@@ -1277,6 +1324,7 @@ Namespace ReportingServices2005
 
         Public Event SetRolePropertiesCompleted As SetRolePropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetScheduleProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetScheduleProperties(ByVal Name As String, ByVal ScheduleID As String, ByVal ScheduleDefinition As ScheduleDefinition)
             Me.Invoke("SetScheduleProperties", New Object() {Name, ScheduleID, ScheduleDefinition})
@@ -1293,6 +1341,7 @@ Namespace ReportingServices2005
 
         Public Event SetSchedulePropertiesCompleted As SetSchedulePropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetSubscriptionProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetSubscriptionProperties(ByVal SubscriptionID As String, ByVal ExtensionSettings As ExtensionSettings, ByVal Description As String, ByVal EventType As String, ByVal MatchData As String, ByVal Parameters As ParameterValue())
             Me.Invoke("SetSubscriptionProperties", New Object() {SubscriptionID, ExtensionSettings, Description, EventType, MatchData, Parameters})
@@ -1309,6 +1358,7 @@ Namespace ReportingServices2005
 
         Public Event SetSubscriptionPropertiesCompleted As SetSubscriptionPropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetSystemPolicies", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetSystemPolicies(ByVal Policies As Policy())
             Me.Invoke("SetSystemPolicies", New Object() {Policies})
@@ -1325,6 +1375,7 @@ Namespace ReportingServices2005
 
         Public Event SetSystemPoliciesCompleted As SetSystemPoliciesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/SetSystemProperties", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub SetSystemProperties(ByVal Properties As [Property]())
             Me.Invoke("SetSystemProperties", New Object() {Properties})
@@ -1341,6 +1392,7 @@ Namespace ReportingServices2005
 
         Public Event SetSystemPropertiesCompleted As SetSystemPropertiesCompletedEventHandler
 
+        <SoapHeader("BatchHeaderValue")>
         <SoapDocumentMethod(Ns & "/UpdateReportExecutionSnapshot", RequestNamespace:=Ns, ResponseNamespace:=Ns, Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)>
         Public Sub UpdateReportExecutionSnapshot(ByVal Report As String)
             Me.Invoke("UpdateReportExecutionSnapshot", New Object() {Report})

@@ -257,4 +257,10 @@ Namespace ReportingServices2005
         Public Property DisplayName() As String
         Public Property Value() As String
     End Class
+    <XmlRoot([Namespace]:="http://schemas.microsoft.com/sqlserver/2005/06/30/reporting/reportingservices", IsNullable:=False)>
+    Public Class BatchHeader
+        Inherits System.Web.Services.Protocols.SoapHeader
+        Public Property BatchID() As String
+    End Class
+
 End Namespace
