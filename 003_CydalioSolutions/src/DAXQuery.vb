@@ -10,7 +10,7 @@ Imports Cydalio.Olap.Data
 ''' text from "DaxCommand".
 ''' </summary>
 Public Class DAXQuery
-  Implements IDAXCommand, IPivotConnection
+  Implements IDAXCommand, IPivotConnection, ISolutionsCommand
 
 #Region " Protected Variables "
     Protected mvarParent As ReportPanel

@@ -482,7 +482,7 @@ Public Class ReportPanel
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property IsValid() As Boolean Implements PowerPanels.Repositories.IBaseObject.IsValid
+    Public ReadOnly Property IsValid() As Boolean Implements IBaseObject.IsValid
         Get
 
             Return mvarIsvalid
@@ -662,7 +662,7 @@ Public Class ReportPanel
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property ID() As String
+    Public ReadOnly Property ID() As String Implements IBaseObject.ID
         Get
 
             Dim myID As String

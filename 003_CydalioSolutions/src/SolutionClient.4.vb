@@ -235,7 +235,7 @@ Partial Public Class SolutionClient
   ''' Each section getter below calls ConfigurationNode up to three times. Any of those calls may
   ''' itself create and save, before this section is created and saved in turn.
   ''' </summary>
-  Public ReadOnly Property ColorSchemaNode() As XmlNode Implements Cydalio.Common.IColorSchema.ColorSchemaNode
+  Public ReadOnly Property ColorSchemaNode() As XmlNode
     Get
       Dim mvarNode As XmlNode = Me.ConfigurationNode.SelectSingleNode("ColorSchema")
 
@@ -248,7 +248,7 @@ Partial Public Class SolutionClient
     End Get
   End Property
 
-  Public ReadOnly Property SuperToolTipNode() As XmlNode Implements Cydalio.Common.IToolTip.SuperToolTipNode
+  Public ReadOnly Property SuperToolTipNode() As XmlNode
     Get
       Dim mvarNode As XmlNode = Me.ConfigurationNode.SelectSingleNode("SuperToolTip")
 
@@ -304,7 +304,7 @@ Partial Public Class SolutionClient
     End Get
   End Property
 
-  Public ReadOnly Property EditorFontNode() As XmlNode Implements Cydalio.Common.IToolTip.EditorFontNode
+  Public ReadOnly Property EditorFontNode() As XmlNode
     Get
       Dim mvarNode As XmlNode = Me.ConfigurationNode.SelectSingleNode("EditorFont")
 

@@ -63,6 +63,14 @@ Partial Public Class SolutionClient
 #End Region
 
 #Region "   Private Methods"
+   ''' <summary>
+   ''' The workspace folder, Documents\PowerPanels, that holds Solutions.Cydalio and
+   ''' SolutionObjects.Cydalio.
+   ''' </summary>
+   Private Function GetRootFolder() As String
+      Return Cydalio.Common.Constants.Files.APPLICATION_ROOT_FOLDER
+   End Function
+
    Private Sub ClearMiscDirectories()
 
       ' All four deletions share one Try, so a failure on one folder skips every folder after it.

@@ -20,7 +20,7 @@ Partial Public Class SolutionFile
 
 #Region " Public Properties "
 
-    Public ReadOnly Property ID As String Implements Cydalio.Common.IBaseObject.ID
+    Public ReadOnly Property ID As String Implements IBaseObject.ID
         Get
             ' Falls back to the document's name while IsNew reports the ID as unset; the first
             ' result is then cached.
@@ -35,7 +35,7 @@ Partial Public Class SolutionFile
     ''' <summary>
     ''' Always empty; the setter ignores the value.
     ''' </summary>
-    Public Property Description As String Implements Cydalio.Common.IBaseObject.Description
+    Public Property Description As String Implements IBaseObject.Description
         Get
             Return String.Empty
         End Get
@@ -44,7 +44,7 @@ Partial Public Class SolutionFile
         End Set
     End Property
 
-    Public Property Comments As String Implements Cydalio.Common.IBaseObject.Comments
+    Public Property Comments As String Implements IBaseObject.Comments
         Get
             ' An unset comment is replaced by String.Empty. The setter ignores the value, so
             ' this is the only value the field receives here.
@@ -59,7 +59,7 @@ Partial Public Class SolutionFile
         End Set
     End Property
 
-    Public ReadOnly Property AllowCascading As Boolean
+    Public ReadOnly Property AllowCascading As Boolean Implements IBaseObject.AllowCascading
         Get
             Return Me.mvarAllowCascading
         End Get

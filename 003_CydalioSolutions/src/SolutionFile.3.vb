@@ -10,7 +10,7 @@ Imports Cydalio.ReportingServices
 Partial Public Class SolutionFile
     Implements Cydalio.Common.IToolTip
     Implements Cydalio.Solutions.IBaseObject
-    Implements Cydalio.Solutions.IPanelDirection
+    Implements Cydalio.Common.IPanelDirection
     Implements Cydalio.Solutions.IDocument
 
 #Region "Public Interface"
@@ -81,7 +81,7 @@ Partial Public Class SolutionFile
     ''' Panels are matched by data source ID, so MyDataSource must not be Nothing whenever any
     ''' panel has a data source.
     ''' </summary>
-    Public Sub ChangeDataSource(ByVal MyDataSource As OLAPDataSources.DataSource)
+    Public Sub ChangeDataSource(ByVal MyDataSource As DataSource)
 
         Dim MyChanged As Boolean
         Dim MyReportSheetTypes As ReportSheetTypes

@@ -24,7 +24,7 @@ Imports Cydalio.Reporting
 Imports DataSource = Cydalio.Solutions.DataSource
 
 Partial Public Class SolutionFile
-    Implements Cydalio.Common.IToolTip, Cydalio.Common.IBaseObject, Cydalio.Common.IPanelDirection
+    Implements Cydalio.Common.IToolTip, IBaseObject, Cydalio.Common.IPanelDirection
     Implements IDocument
 
 #Region "Methods - Private"

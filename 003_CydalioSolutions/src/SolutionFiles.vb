@@ -2,7 +2,7 @@ Imports Cydalio.PowerPanels.Core
 Imports Cydalio.Common
 
 Partial Public Class SolutionFile
-    Implements Common.IToolTip, Common.IBaseObject, Common.IPanelDirection, Common.IDocument
+    Implements Common.IToolTip, IBaseObject, Common.IPanelDirection, IDocument
 
 End Class
 

@@ -115,7 +115,7 @@ Public Class SqlQuery
         End Set
     End Property
 
-    Public Overloads ReadOnly Property ConnectionNode() As System.Xml.XmlNode Implements Cydalio.Olap.Data.IPPConnection.ConnectionNode
+    Public Overloads ReadOnly Property ConnectionNode() As System.Xml.XmlNode
         Get
             ' This is looked up on every access rather than cached, so it always reflects the
             ' current XML under RootNode.
@@ -123,7 +123,7 @@ Public Class SqlQuery
         End Get
     End Property
 
-    Public Overloads ReadOnly Property SqlCommandNode() As Xml.XmlNode Implements Cydalio.Olap.Data.ISQLCommand.SqlCommandNode
+    Public Overloads ReadOnly Property SqlCommandNode() As Xml.XmlNode
         Get
             Return XMLHelper.GetXmlNode(Me.RootNode, "SqlCommand")
         End Get
@@ -182,7 +182,7 @@ Public Class SqlQuery
         End Set
     End Property
 
-    Public Overloads Property DataSourceID() As String
+    Public Overloads Property DataSourceID() As String Implements Cydalio.Olap.Data.IPPConnection.DataSourceID
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "DataSourceID")
         End Get
@@ -200,7 +200,7 @@ Public Class SqlQuery
         End Set
     End Property
 
-    Public Property DataSourceName() As String
+    Public Property DataSourceName() As String Implements Cydalio.Olap.Data.IPPConnection.DataSourceName
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "DataSource")
         End Get
