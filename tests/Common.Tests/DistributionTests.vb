@@ -1,4 +1,5 @@
 Imports Xunit
+Imports Cydalio.Common.Math.Statistics
 Imports Cydalio.Common.Math.Statistics.Distributions
 
 Public Class DistributionTests
@@ -10,6 +11,24 @@ Public Class DistributionTests
         N.Scale = 2
         Assert.Equal(0.5, N.CDF(10), 6)
         Assert.Equal(0.841345, N.CDF(12), 4)
+    End Sub
+
+    <Fact>
+    Public Sub RayleighCdfComesFromTheChiWithTwoDegreesOfFreedom()
+        ' Rayleigh CDF: 1 - exp(-x^2 / (2 sigma^2)); x = sigma gives 1 - exp(-1/2).
+        Assert.Equal(1 - System.Math.Exp(-0.5), New Rayleigh(1).CDF(1), 4)
+    End Sub
+
+    <Fact>
+    Public Sub DescriptiveStatisticsSummariseTheValues()
+        Dim Stats As New DescriptiveStatistics(New Double() {2, 4, 4, 4, 5, 5, 7, 9})
+        Assert.Equal(8, Stats.Count)
+        Assert.Equal(40, Stats.Sum, 9)
+        Assert.Equal(5, Stats.MeanAverage, 9)
+        Assert.Equal(4.5, Stats.Median, 9)
+        ' The sample standard deviation divides by n - 1: sqrt(32 / 7).
+        Assert.Equal(System.Math.Sqrt(32 / 7), Stats.StdDev, 9)
+        Assert.Equal(9, Stats.Max, 9)
     End Sub
 
 End Class

@@ -245,7 +245,7 @@ Namespace Math.Statistics.Distributions
                 'To avoid numerical problems at the limit
                 If mvarShape <= 100 Then
                     'Calculates CDF
-                    mvarTemp = SpecialFunctions.GammaIncomplete(0.5 * Standard.Power((X - mvarLocation) / mvarScale, 2), mvarShape / 2)
+                    mvarTemp = SpecialFunctions.GammaIncomplete(mvarShape / 2, 0.5 * Standard.Power((X - mvarLocation) / mvarScale, 2))
                 Else
                     mvarTemp = Double.NaN
                 End If
@@ -268,7 +268,7 @@ Namespace Math.Statistics.Distributions
                 'To avoid numerical problems at the limit
                 If C <= 100 Then 'Shape <= 100
                     'Calculates CDF
-                    mvarTemp = SpecialFunctions.GammaIncomplete(0.5 * Standard.Power((X - A) / B, 2), C / 2)
+                    mvarTemp = SpecialFunctions.GammaIncomplete(C / 2, 0.5 * Standard.Power((X - A) / B, 2))
                 Else
                     mvarX2 = New Normal(A, B)
                     mvarTemp = mvarX2.CDF(X)

@@ -1,0 +1,53 @@
+Imports Xunit
+Imports System.Xml
+Imports Cydalio.Common
+Imports Cydalio.Common.Graph
+
+Public Class ReportFileTests
+
+    <Fact>
+    Public Sub CDataValuesAreReadAndWrittenByElementName()
+        Dim Doc As New XmlDocument
+        Doc.LoadXml("<Report><ServerUrl><![CDATA[http://localhost/ReportServer]]></ServerUrl><Path>plain</Path></Report>")
+        Dim Root As XmlNode = Doc.DocumentElement
+        Assert.Equal("http://localhost/ReportServer", XMLHelper.ParseCDataSection(Root, "ServerUrl"))
+        Assert.Equal("", XMLHelper.ParseCDataSection(Root, "Path"))
+        XMLHelper.SetCDataSectionValue(Root, "ServerUrl", "http://localhost/Other")
+        Assert.Equal("http://localhost/Other", XMLHelper.ParseCDataSection(XMLHelper.GetXmlNode(Root, "ServerUrl")))
+        Assert.Null(XMLHelper.GetXmlNode(Root, "Missing"))
+    End Sub
+
+    <Fact>
+    Public Sub GuidsAndUncNamesFollowTheReportFileRules()
+        Dim Id As String = Strings.GuidHelper.GetGUID(False, True)
+        Assert.Matches("^_[0-9A-F]{8}-[0-9A-F]{4}-[0-9A-F]{4}-[0-9A-F]{4}-[0-9A-F]{12}$", Id)
+        Assert.True(Files.Filenames.IsUNCName("\\server\share"))
+        Assert.False(Files.Filenames.IsUNCName("C:\reports"))
+        Assert.False(Files.Filenames.IsUNCName("\"))
+    End Sub
+
+    <Fact>
+    Public Sub GraphColourSchemesAndSeriesSurviveSavingAndLoading()
+        Dim Scheme As PivotGraphColorGenerator = PivotGraphColorGenerator.GetDefault("Red Sky")
+        Dim Doc As New XmlDocument
+        Dim Element As XmlElement = Doc.CreateElement("PivotGraphColorGenerator")
+        Element.AppendChild(Doc.CreateCDataSection(Scheme.BuildString()))
+        Dim Loaded As New PivotGraphColorGenerator
+        Assert.True(Loaded.ParserXMLNode(Element))
+        Assert.Equal("Red Sky", Loaded.Name)
+        Assert.Equal(ColorTranslator.FromOle(128).ToArgb, Loaded.DataPoint1Color.ToArgb)
+        Assert.Equal(Scheme.DataPoint50Color.ToArgb, Loaded.DataPoint50Color.ToArgb)
+
+        Dim Series As New PivotGraphChartDataSeries(Nothing)
+        Series(3).Color = Color.Red
+        Series(3).Thickness = 4
+        Element = Doc.CreateElement("DataSeries")
+        Element.InnerXml = Series.BuildString()
+        Dim Copy As New PivotGraphChartDataSeries(Nothing)
+        Assert.True(Copy.ParserXMLNode(Element))
+        Assert.Equal(Color.Red.ToArgb, Copy(3).Color.ToArgb)
+        Assert.Equal(4, Copy(3).Thickness)
+        Assert.Equal(3, Copy(3).Index)
+    End Sub
+
+End Class
