@@ -26,6 +26,14 @@ Namespace ObjectModel
                 mvarCatalogItem = value
             End Set
         End Property
+        ''' <summary>
+        ''' The wrapped ServiceItem, under the name the explorers and viewers read it by.
+        ''' </summary>
+        Public ReadOnly Property CatalogItem() As ReportingServices2005.CatalogItem
+            Get
+                Return mvarCatalogItem
+            End Get
+        End Property
         Public ReadOnly Property ServerUrl() As String
             Get
                 ' Needs Server set first, or this throws NullReferenceException.
