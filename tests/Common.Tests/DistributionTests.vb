@@ -20,8 +20,11 @@ Public Class DistributionTests
     End Sub
 
     <Fact>
-    Public Sub DescriptiveStatisticsSummariseTheValues()
-        Dim Stats As New DescriptiveStatistics(New Double() {2, 4, 4, 4, 5, 5, 7, 9})
+    Public Sub DescriptiveStatisticsSummariseTheCellsOfAMeasure()
+        ' A measure hands its cells over as a two-dimensional array of objects.
+        Dim Cells As Array = New Object(,) {{2, 4}, {4, 4}, {5, 5}, {7, 9}}
+        Dim Stats As New DescriptiveStatistics
+        Stats.SetData(Cells, False)
         Assert.Equal(8, Stats.Count)
         Assert.Equal(40, Stats.Sum, 9)
         Assert.Equal(5, Stats.MeanAverage, 9)
