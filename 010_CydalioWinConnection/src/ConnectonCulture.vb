@@ -23,7 +23,15 @@ Public Class ConnectonCulture
         CreateInstance = New ConnectonCulture(MyLanguage)
     End Function
 
-    Public Overridable Sub ResetLanguage()
+    ''' <summary>
+    ''' Sets the culture of the captions directly, for a caller that holds a CultureInfo rather
+    ''' than a LanguageEnum.
+    ''' </summary>
+    Public Shared Sub ResetLanguage(ByVal MyCulture As Globalization.CultureInfo)
+        My.Resources.PowerPanels.Culture = MyCulture
+    End Sub
+
+    Public Overridable Sub ResetLanguage() Implements ILocalization.ResetLanguage
         ' The base Languages setter always leaves a culture set, so this branch runs only when
         ' that setter was overridden without calling the base one.
         Dim IsNothing As Boolean = mvarCulture Is Nothing
@@ -36,7 +44,7 @@ Public Class ConnectonCulture
         My.Resources.PowerPanels.Culture = mvarCulture
     End Sub
 
-    Public Overridable Property Languages() As LanguageEnum
+    Public Overridable Property Languages() As LanguageEnum Implements ILocalization.Languages
         Get
             Languages = mvarLanguage
         End Get
