@@ -81,6 +81,18 @@ Partial Public Class StartPageNode
         Container.Add(Me)
     End Sub
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        mvarImageIndex = -1
+    End Sub
+
+    Public Sub New(ByVal MyStartPage As StartPage, ByVal MyLevel As StartPageLevel)
+        Me.New()
+        mvarStartPage = MyStartPage
+        mvarSuperLevel = MyLevel
+    End Sub
+
     'Component overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         ' An exception while disposing the components is swallowed, so the base Dispose in Finally
