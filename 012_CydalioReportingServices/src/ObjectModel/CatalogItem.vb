@@ -34,6 +34,11 @@ Namespace ObjectModel
                 Return mvarCatalogItem
             End Get
         End Property
+        ''' <summary>
+        ''' An obfuscated name that Folder sets to each child's service item and reads its own path
+        ''' from; declared as those callers need it, apart from ServiceItem.
+        ''' </summary>
+        Friend Property a() As ReportingServices2005.CatalogItem
         Public ReadOnly Property ServerUrl() As String
             Get
                 ' Needs Server set first, or this throws NullReferenceException.

@@ -34,7 +34,7 @@ Public Class Folder
                     Dim childCollection() As RS2005.CatalogItem
                     With CType(Me.Server, RS2005.ReportingService2005)
                         ' False lists direct children only, not the subtree.
-                        childCollection = .ListChildren(Me.ServiceItem.Path, False)
+                        childCollection = .ListChildren(Me.a.Path, False)
                         Dim lCatalogItem As CatalogItem
                         For Each child As RS2005.CatalogItem In childCollection
                             Select Case child.Type
@@ -54,7 +54,7 @@ Public Class Folder
                                 Case Else
                                     lCatalogItem = New Unknown
                             End Select
-                            lCatalogItem.ServiceItem = child
+                            lCatalogItem.a = child
                             lCatalogItem.Server = Me.Server
                             mvarCatalogItems.Add(lCatalogItem)
                         Next
@@ -76,7 +76,7 @@ Public Class Folder
         Dim lCatalogItem As CatalogItem = Nothing
         Try
             With CType(Me.Server, RS2005.ReportingService2005)
-                childCollection = .ListChildren(Me.ServiceItem.Path, False)
+                childCollection = .ListChildren(Me.a.Path, False)
                 For Each child As RS2005.CatalogItem In childCollection
                     Select Case child.Type
                         Case RS2005.ItemTypeEnum.Report
@@ -94,7 +94,7 @@ Public Class Folder
                         Case Else
                             lCatalogItem = New Unknown
                     End Select
-                    lCatalogItem.ServiceItem = child
+                    lCatalogItem.a = child
                     lCatalogItem.Server = Me.Server
                     ' A Nothing name throws here and is caught, giving Nothing.
                     If lCatalogItem.Name.ToUpper.Equals(MyName.ToUpper) Then
