@@ -12,6 +12,18 @@ Imports Cydalio.Common.ErrorInfo
 Public Class XMLHelper
 
     ''' <summary>
+    ''' The encoding report and configuration files are written in; ReadFile finds it by its byte
+    ''' order mark.
+    ''' </summary>
+    Public Shared ReadOnly xmlEncoding As Encoding = Encoding.UTF8
+
+    Public Shared Sub SaveXML(ByVal Document As XmlDocument, ByVal Filename As String)
+        Using MyWriter As New StreamWriter(Filename, False, xmlEncoding)
+            Document.Save(MyWriter)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Read XML File
     ''' </summary>
     Public Shared Function ReadFile(ByVal Filename As String, ByRef MyErrorInfo As ApplicationError) As String

@@ -18,6 +18,23 @@ Public Class ReportFileTests
     End Sub
 
     <Fact>
+    Public Sub SavedDocumentsReadBackWithTheirText()
+        Dim Doc As New XmlDocument
+        Doc.LoadXml("<Solutions><Solution><![CDATA[Umsatz " & ChrW(252) & "ber Zeit]]></Solution></Solutions>")
+        Dim File As String = System.IO.Path.GetTempFileName()
+        Try
+            XMLHelper.SaveXML(Doc, File)
+            Dim MyError As ErrorInfo.ApplicationError = Nothing
+            Dim Copy As New XmlDocument
+            Copy.LoadXml(XMLHelper.ReadFile(File, MyError))
+            Assert.Null(MyError)
+            Assert.Equal("Umsatz " & ChrW(252) & "ber Zeit", XMLHelper.ParseCDataSection(Copy.DocumentElement, "Solution"))
+        Finally
+            System.IO.File.Delete(File)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GuidsAndUncNamesFollowTheReportFileRules()
         Dim Id As String = Strings.GuidHelper.GetGUID(False, True)
         Assert.Matches("^_[0-9A-F]{8}-[0-9A-F]{4}-[0-9A-F]{4}-[0-9A-F]{4}-[0-9A-F]{12}$", Id)
