@@ -28,4 +28,23 @@ Public Class PivotStyleTests
         Assert.Equal(Cydalio.Win.Controls.LinearGradientMode.Vertical, Read.GradientMode)
     End Sub
 
+    <Fact>
+    Public Sub HeaderLineStylesTakeTheColourSchemeOfTheReport()
+        Dim Grid As New C1.Win.C1FlexGrid.C1FlexGrid()
+        GridCommon.AddPivotTableStyle(Grid, "FixedRowHeaderStyleLine")
+        GridCommon.AddPivotTableStyle(Grid, "FixedColumnHeaderStyleLine")
+
+        GridCommon.AdjustColorSchema(Grid, New Scheme With {.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Black})
+
+        For Each Name As String In {"FixedRowHeaderStyleLine", "FixedColumnHeaderStyleLine"}
+            Assert.Equal(Color.FromArgb(190, 190, 190).ToArgb(), Grid.Styles(Name).BackColor.ToArgb())
+            Assert.Equal(GridCommon.RootBorderColor(Cydalio.Common.Constants.ColorSchemaEnum.Black), Grid.Styles(Name).Border.Color)
+        Next
+    End Sub
+
+    Private Class Scheme
+        Implements Cydalio.Common.IColorSchema
+        Public Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+    End Class
+
 End Class
