@@ -22,7 +22,7 @@ Public MustInherit Class CVMultiReport
     Dim mvarFirstPass As Boolean = True
     Dim mvarOwnerForm As System.Windows.Forms.Form
     Dim mvarCVDocumentSource As CVDocumentSourceEnum
-    Public Event UIMessageEvent(ByVal MySource As String, ByVal MyMessage As String, ByVal mySender As Object) Implements ILocalization.UIMessageEvent
+    Public Event UIMessageEvent(ByVal MySource As String, ByVal MyMessage As String, ByVal mySender As Object)
 
 
     Public Event IsDirtyChanged(ByVal Dirty As Boolean) Implements IBaseDocument.IsDirtyChanged

@@ -5,8 +5,6 @@ Partial Public MustInherit Class CVReportSheet
     Inherits C1.Win.C1Command.C1DockingTabPage
     Implements Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization
 
-    Public WithEvents DAXTable As DAXTable
-
     Public Overridable ReadOnly Property CurrentPanel() As SmartPanel
         Get
             ' When no panel has been chosen, this falls back to the first panel of the first
