@@ -467,6 +467,7 @@ Namespace C1.Win.C1Chart
         Public Property GradientStyle As GradientStyleEnum
         Public Property Alpha As Integer = 255
         Public Property HatchStyle As HatchStyleEnum = HatchStyleEnum.None
+        Public Property Opacity As Double = 1
     End Class
 
     Public Class SeriesStyle
@@ -588,6 +589,9 @@ Namespace C1.Win.C1Chart
         Public Property ClusterWidth As Integer = 50
         Public Property ClusterOverlap As Integer
         Public Property MultiRow As Boolean
+        Public Property Use3D As Boolean
+        Public Property ColorEachPoint As Boolean
+        Public Property VaryColors As Boolean
     End Class
 
     Public Class PieProperties
@@ -596,6 +600,19 @@ Namespace C1.Win.C1Chart
         Public Property Start As Integer
         Public Property Thickness As Integer
         Public Property OtherThreshold As Double
+        Public Property ThresholdValue As Double
+    End Class
+
+    Public Class RadarProperties
+        Public Property Degrees As Boolean = True
+        Public Property Filled As Boolean
+        Public Property Reversed As Boolean
+        Public Property StartAngle As Double
+    End Class
+
+    Public Class HiLoProperties
+        Public Property FillFalling As Boolean = True
+        Public Property FillTransparent As Boolean = True
     End Class
 
     Public Class BubbleProperties
@@ -612,6 +629,46 @@ Namespace C1.Win.C1Chart
         Public Property Shading As ShadingEnum
     End Class
 
+    ''' <summary>One part of a visual effect (light, shadow, outline, edge, colors) and its settings.</summary>
+    Public Class VisualEffectPart
+        Public Property Enabled As Boolean
+        Public Property Transparency As Double
+        Public Property Opacity As Double = 1
+        Public Property Offset As Double
+        Public Property Width As Double
+        Public Property Rounding As Double
+        Public Property Shape As LightShapeEnum
+        Public Property Gradient As LightGradientEnum
+        Public Property Intensity As Double
+        Public Property Angle As Double
+        Public Property Size As Double
+        Public Property Shift As Double
+        Public Property Scale As Double
+        Public Property Focus As Double
+        Public Property Soft As Boolean
+        Public Property Saturation As Double
+        Public Property HueShift As Double
+        Public Property Brightness As Double
+    End Class
+
+    ''' <summary>A set of visual effects (a preset of the chart, a style of its effects list).</summary>
+    Public Class VisualEffectsPreset
+        Public Property Enabled As Boolean
+        Public Property Transparency As Double
+        Public Property Opacity As Double = 1
+        Public Property Angle As Double
+        Public ReadOnly Property Shape As New VisualEffectPart()
+        Public ReadOnly Property Shadow As New VisualEffectPart()
+        Public ReadOnly Property Outline As New VisualEffectPart()
+        Public ReadOnly Property Light As New VisualEffectPart()
+        Public ReadOnly Property Edge As New VisualEffectPart()
+        Public ReadOnly Property Colors As New VisualEffectPart()
+    End Class
+
+    Public Class ChartVisualEffectsData
+        Public ReadOnly Property Presets As New List(Of VisualEffectsPreset) From {New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset()}
+    End Class
+
     ''' <summary>One plot of the chart: a chart type and its series.</summary>
     Public Class ChartGroup
         Friend mChart As C1Chart
@@ -619,6 +676,17 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property ChartData As New ChartData()
         Public Property Stacked As Boolean
         Public Property Stacked100Percent As Boolean
+        Public Property Is100Percent As Boolean
+            Get
+                Return Stacked100Percent
+            End Get
+            Set(value As Boolean)
+                Stacked100Percent = value
+            End Set
+        End Property
+        Public Property Opacity As Double = 1
+        Public ReadOnly Property Radar As New RadarProperties()
+        Public ReadOnly Property HiLoData As New HiLoProperties()
         Public Property Use3D As Boolean
         Public Property UseVisualEffects As Boolean
         Public Property Visible As Boolean = True
@@ -732,6 +800,8 @@ Namespace C1.Win.C1Chart
         Public Property Scale As Double = 1
         Public Property Alignment As StringAlignment
         Public Property Size As Integer
+        Public Property SmallChange As Double
+        Public Property Value As Double
     End Class
 
     ''' <summary>An axis: range (automatic unless set), ticks, grid lines, annotation and value labels.</summary>
@@ -748,6 +818,14 @@ Namespace C1.Win.C1Chart
         Public Property AnnoFormat As FormatEnum
         Public Property AnnoFormatString As String = ""
         Public Property AnnoMethod As AnnotationMethodEnum
+        Public Property AnnotationMethod As AnnotationMethodEnum
+            Get
+                Return AnnoMethod
+            End Get
+            Set(value As AnnotationMethodEnum)
+                AnnoMethod = value
+            End Set
+        End Property
         Public Property AnnotationRotation As Integer
         Public Property NoAnnoOverlap As Boolean
         Public Property TickLabels As TickLabelsEnum = TickLabelsEnum.NextToAxis
@@ -842,6 +920,8 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Transparency As New Transparency()
         Public ReadOnly Property Bar As New BarProperties()
         Public ReadOnly Property Pie As New PieProperties()
+        Public Property AlternateBackground As Boolean
+        Public Property Boxed As Boolean
     End Class
 
     Public Class Area
@@ -923,6 +1003,7 @@ Namespace C1.Win.C1Chart
 
     Public Class VisualEffects
         Public ReadOnly Property Items As New Dictionary(Of VisualEffectsStyle, VisualEffectsItem)
+        Public ReadOnly Property Styles As New List(Of VisualEffectsPreset) From {New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset()}
         Public Sub New()
             For Each v As VisualEffectsStyle In [Enum].GetValues(GetType(VisualEffectsStyle))
                 Items(v) = New VisualEffectsItem()
@@ -946,6 +1027,7 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property ChartLabels As New ChartLabels()
         Public ReadOnly Property Interaction As New Interaction()
         Public ReadOnly Property VisualEffects As New VisualEffects()
+        Public ReadOnly Property VisualEffectsData As New ChartVisualEffectsData()
         Public ReadOnly Property Style As New Style()
         Public ReadOnly Property PropBag As New PropBag()
         Public Property ColorGeneration As ColorGeneration

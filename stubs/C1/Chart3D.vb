@@ -158,6 +158,31 @@ Namespace C1.Win.C1Chart3D
         Public Property ForeColor As Color = Color.Black
         Public Property Font As Font = SystemFonts.DefaultFont
         Public Property GradientStyle As Integer
+        Public Property Gradient As Integer
+            Get
+                Return GradientStyle
+            End Get
+            Set(value As Integer)
+                GradientStyle = value
+            End Set
+        End Property
+        Public Property AlignHorz As AlignHorzEnum
+            Get
+                Return HorizontalAlignment
+            End Get
+            Set(value As AlignHorzEnum)
+                HorizontalAlignment = value
+            End Set
+        End Property
+        Public Property AlignVert As AlignVertEnum
+            Get
+                Return VerticalAlignment
+            End Get
+            Set(value As AlignVertEnum)
+                VerticalAlignment = value
+            End Set
+        End Property
+        Public Property Opacity As Double = 1
         Public Property HatchStyle As Integer = -1
         Public Property HorizontalAlignment As AlignHorzEnum = AlignHorzEnum.Center
         Public Property VerticalAlignment As AlignVertEnum = AlignVertEnum.Center
@@ -376,8 +401,14 @@ Namespace C1.Win.C1Chart3D
         Public ReadOnly Property SeriesList As New List(Of Chart3DStyle)
     End Class
 
+    Public Class BarColor
+        Public Property Color As Color
+        Public Property Row As Integer
+        Public Property Column As Integer
+    End Class
+
     Public Class Chart3DBar
-        Public Property BarColors As Color()
+        Public ReadOnly Property BarColors As New List(Of BarColor)
         Public Property TopFormat As BarFormatEnum
         Public Property BottomFormat As BarFormatEnum
         Public Property RowFormat As BarFormatEnum

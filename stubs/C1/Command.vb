@@ -130,6 +130,11 @@ Namespace C1.Win.C1Command
         Public Event TabPageClosed As TabPageEventHandler
         Public Event SelectedIndexChanging As SelectedIndexChangingEventHandler
         Public ReadOnly Property Pages As C1DockingTabPages
+        Public ReadOnly Property Tabs As TabPageCollection
+            Get
+                Return TabPages
+            End Get
+        End Property
         Private mLastIndex As Integer = -1
 
         Public Sub New()
@@ -209,6 +214,19 @@ Namespace C1.Win.C1Command
     Public Class C1DockingTabPage
         Inherits TabPage
         Public Property CaptionText As String
+        Public Property TabCaption As String
+            Get
+                Return Text
+            End Get
+            Set(value As String)
+                Text = value
+            End Set
+        End Property
+        Public ReadOnly Property ParentForm As Form
+            Get
+                Return FindForm()
+            End Get
+        End Property
         Public Property TabBackColor As Color
         Public Property Image As Image
         Public Property ToolTipText2 As String

@@ -296,6 +296,11 @@ Namespace C1.Win.C1FlexGrid
         Friend mGrid As C1FlexGridBase
         Private mName As String
         Public ReadOnly Property Border As CellBorder
+        Public ReadOnly Property Borders As CellBorder
+            Get
+                Return Border
+            End Get
+        End Property
         Public Property UserData As Object
 
         Friend Sub New(name As String, parent As CellStyle, grid As C1FlexGridBase)
@@ -1153,6 +1158,12 @@ Namespace C1.Win.C1FlexGrid
                 Return r1 = r2 AndAlso c1 = c2
             End Get
         End Property
+        Public Function ContainsRow(row As Integer) As Boolean
+            Return row >= TopRow AndAlso row <= BottomRow
+        End Function
+        Public Function ContainsCol(col As Integer) As Boolean
+            Return col >= LeftCol AndAlso col <= RightCol
+        End Function
         Public Function Contains(row As Integer, col As Integer) As Boolean
             Return row >= TopRow AndAlso row <= BottomRow AndAlso col >= LeftCol AndAlso col <= RightCol
         End Function
@@ -1670,7 +1681,7 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public ReadOnly Property Selection As CellRange
+        Public Overridable ReadOnly Property Selection As CellRange
             Get
                 Return New CellRange(Me, mRow, mCol, mRowSel, mColSel)
             End Get
@@ -1703,9 +1714,22 @@ Namespace C1.Win.C1FlexGrid
                 RaiseEvent AfterRowColChange(Me, New RangeEventArgs(oldRange, newRange))
                 RaiseEvent EnterCell(Me, EventArgs.Empty)
             End If
-            RaiseEvent AfterSelChange(Me, New RangeEventArgs(oldRange, newRange))
+            OnAfterSelChange(New RangeEventArgs(oldRange, newRange))
             RaiseEvent SelChange(Me, EventArgs.Empty)
         End Sub
+
+        Protected Overridable Sub OnAfterSelChange(e As RangeEventArgs)
+            RaiseEvent AfterSelChange(Me, e)
+        End Sub
+
+        ''' <summary>The form the grid is on.</summary>
+        Public ReadOnly Property ParentForm As Form
+            Get
+                Return FindForm()
+            End Get
+        End Property
+
+        Public ReadOnly Property PrintParameters As New GridPrintParameters(Me)
 
         Public ReadOnly Property MouseRow As Integer
             Get
@@ -1798,7 +1822,7 @@ Namespace C1.Win.C1FlexGrid
             Return GetMergedRange(row, col, True)
         End Function
 
-        Public Function GetMergedRange(row As Integer, col As Integer, clip As Boolean) As CellRange
+        Public Overridable Function GetMergedRange(row As Integer, col As Integer, clip As Boolean) As CellRange
             Dim rg As New CellRange(Me, row, col, row, col)
             If AllowMerging = AllowMergingEnum.None OrElse Not CanMerge(row, col) Then Return rg
             Dim text = GetDataDisplay(row, col)

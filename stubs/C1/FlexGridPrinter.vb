@@ -13,6 +13,21 @@ Namespace C1.Win.C1FlexGrid
         Public Property Font As Font
     End Class
 
+    ''' <summary>The grid's own printing: PrintDocument prints its table.</summary>
+    Public Class GridPrintParameters
+        Private ReadOnly mGrid As C1FlexGridBase
+        Friend Sub New(grid As C1FlexGridBase)
+            mGrid = grid
+        End Sub
+        Public ReadOnly Property PrintDocument As Drawing.Printing.PrintDocument
+            Get
+                Dim doc As New C1PrintDocument()
+                doc.Body.Children.Add(New C1FlexGridPrinter(mGrid).MakeGridTable(doc))
+                Return doc
+            End Get
+        End Property
+    End Class
+
     Public Class C1FlexGridPrinter
         Private ReadOnly mGrid As C1FlexGridBase
         Public Property PrintInfo As New C1FlexGridPrintInfo()

@@ -133,6 +133,13 @@ Namespace C1.C1Preview
         End Sub
     End Class
 
+    Public Class LineCoordinates
+        Public Property X1 As Unit
+        Public Property Y1 As Unit
+        Public Property X2 As Unit
+        Public Property Y2 As Unit
+    End Class
+
     Public Class ImageAlign
         Public Property AlignHorz As ImageAlignHorzEnum
         Public Property AlignVert As ImageAlignVertEnum
@@ -301,14 +308,8 @@ Namespace C1.C1Preview
 
     Public Class RenderLine
         Inherits RenderObject
-        Public Property Line As LineDef
-            Get
-                Return Style.ShapeLine
-            End Get
-            Set(value As LineDef)
-                Style.ShapeLine = value
-            End Set
-        End Property
+        ''' <summary>Where the line runs inside its box (kept; the line is drawn across the box).</summary>
+        Public ReadOnly Property Line As New LineCoordinates()
         Friend Overrides Function OwnSlices(g As Graphics, width As Single) As IEnumerable(Of Slice)
             Dim lw = CSng(Math.Max(1, Style.ShapeLine.Width.ConvertUnit(UnitTypeEnum.Inch) * 100))
             Return {New Slice With {.Height = lw + 4, .Owner = Me, .Draw = Sub(gr, r)
@@ -404,6 +405,19 @@ Namespace C1.C1Preview
         Public Property DefaultUnit As UnitTypeEnum = UnitTypeEnum.Inch
         Public Property PageUnit As UnitTypeEnum = UnitTypeEnum.Inch
         Public Property AllowNonReflowableDocs As Boolean
+        ''' <summary>The printer settings the document prints with.</summary>
+        Public ReadOnly Property PrintSettings As New PrintSettingsHolder(Me)
+        Public Class PrintSettingsHolder
+            Private ReadOnly mDoc As PrintDocument
+            Friend Sub New(doc As PrintDocument)
+                mDoc = doc
+            End Sub
+            Public ReadOnly Property PrinterSettings As PrinterSettings
+                Get
+                    Return mDoc.PrinterSettings
+                End Get
+            End Property
+        End Class
         Public Property PageSettings As PageSettings
             Get
                 Return DefaultPageSettings

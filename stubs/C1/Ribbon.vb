@@ -405,6 +405,11 @@ Namespace C1.Win.C1Ribbon
             Items = New RibbonItemCollection(Sub() Items.Fill(item.DropDownItems)) With {.Owner = Me}
         End Sub
         Public Property WideDropDown As Boolean
+        Public ReadOnly Property DropDownItems As RibbonItemCollection
+            Get
+                Return Items
+            End Get
+        End Property
     End Class
 
     Public Class RibbonMenu
