@@ -15,6 +15,7 @@ Partial Public Class ParserHierarchy
     Private mvarDisplayMode As PivotDisplayMode
     Private mvarIncludeTotals As Boolean
     Private mvarTotalSetName As String
+    Private mvarTotalSet As Connectors.Olap.CalculatedSet
     Private mvarVisualTotals As Boolean
 
     ''' <summary>

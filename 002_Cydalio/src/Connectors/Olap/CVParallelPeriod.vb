@@ -14,6 +14,21 @@ Namespace Connectors.Olap
         Dim mvarStartMember As Member
         Dim mvarEndMember As Member
 
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal MyMember As CVRangeMember, ByVal MyLevel As Level, ByVal MyLag As Integer, ByVal MyOption As Cydalio.Olap.Data.ParallelPeriodOption)
+            Me.New(MyMember.StartMember, MyLevel, MyLag, MyOption)
+            mvarEndMember = MyMember.EndMember
+        End Sub
+
+        Public Sub New(ByVal MyMember As Member, ByVal MyLevel As Level, ByVal MyLag As Integer, ByVal MyOption As Cydalio.Olap.Data.ParallelPeriodOption)
+            mvarStartMember = MyMember
+            mvarLevel = MyLevel
+            mvarLag = MyLag
+            mvarCPOption = MyOption
+        End Sub
+
         ''' <summary>
         ''' Returns Nothing when the node has no children. Only Level, Lag and ParallelPeriodOption
         ''' elements are read, and other names are skipped. An empty element keeps the value given

@@ -7,6 +7,16 @@ Namespace Connectors.Olap
         Private mvarLevel As Level
         Private mvarStartMember As Member
         Private mvarEndMember As Member
+
+        Public Sub New(ByVal MyMember As CVRangeMember, ByVal MyLevel As Level)
+            Me.New(MyMember.StartMember, MyLevel)
+            mvarEndMember = MyMember.EndMember
+        End Sub
+
+        Public Sub New(ByVal MyMember As Member, ByVal MyLevel As Level)
+            mvarStartMember = MyMember
+            mvarLevel = MyLevel
+        End Sub
         ''' <summary>
         ''' Returns Nothing when the node has no children. Only "Level" children are read, and a
         ''' later non-empty "Level" overrides an earlier one. Empty text leaves Level unset.

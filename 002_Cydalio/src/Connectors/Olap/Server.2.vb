@@ -38,6 +38,20 @@ Namespace Connectors.Olap
         OperatorNot = 7                     ' /// <summary>OperatorNot</summary>
         OperatorBetween = 8                 ' /// <summary>OperatorBetween</summary>
         OperatorOutside = 9                 ' /// <Summary>OperatorOutside</Summary>
+        OperatorNoSort = OperatorNone
+        OperatorLessThan = OperatorLess
+        OperatorLessThanOrEqual = OperatorLessOrEqual
+        OperatorGreaterThanOrEqual = OperatorMoreOrEqual
+        OperatorGreaterThan = OperatorMore
+        OperatorNotEqual = OperatorDifferent
+        OperatorMajorThan = OperatorMore
+        OperatorMajorThanOrEqual = OperatorMoreOrEqual
+        [Equals] = OperatorEqual
+        IsGreaterThan = OperatorMore
+        IsGreaterOrEqual = OperatorMoreOrEqual
+        IsLessThan = OperatorLess
+        IsLessOrEqual = OperatorLessOrEqual
+        IsNotEqual = OperatorDifferent
     End Enum
 
     ''' <summary>
@@ -49,6 +63,11 @@ Namespace Connectors.Olap
         ExpressionOr = 2                    ' /// <summary>ExpressionOr</summary>
         ExpressionAndNot = 3                ' /// <summary>ExpressionAndNot</summary>
         ExpressionOrNot = 4                 ' /// <summary>ExpressionOrNot</summary>
+        None = ExpressionNone
+        [And] = ExpressionAnd
+        [Or] = ExpressionOr
+        AndNot = ExpressionAndNot
+        OrNot = ExpressionOrNot
     End Enum
 
     ''' <summary>

@@ -417,6 +417,9 @@ Public Enum IconSetsEnum
     ''' </summary>
     ''' <remarks></remarks>
     Boxes3
+    Type3Arrows = Arrows3
+    Type3ArrowsGray
+    Type3TrafficLightsUnrimmed
 End Enum
 ''' <summary>
 ''' Rule Enumeration
@@ -560,6 +563,7 @@ Public Enum PivotDisplayMode
     Simple = 0
     Pivot = 1
     Table = 2
+    Detail = Pivot
 End Enum
 
 ''' <summary>

@@ -51,7 +51,7 @@ Public Class IconSetFormattingRule
             If String.IsNullOrEmpty(MyNode.InnerText) Then Exit Function
             ' XmlConvert reads the culture-invariant form, so "0.5" parses but "0,5" throws and
             ' the Catch returns False.
-            Value1 = Xml.XmlConvert.ToDouble(MyNode.InnerText)
+            Value1 = System.Xml.XmlConvert.ToDouble(MyNode.InnerText)
 
             '''' Operator1
             MyNode = MySourceNode.SelectSingleNode("Operator1")
@@ -63,7 +63,7 @@ Public Class IconSetFormattingRule
             MyNode = MySourceNode.SelectSingleNode("Value2")
             If MyNode Is Nothing Then Exit Function
             If String.IsNullOrEmpty(MyNode.InnerText) Then Exit Function
-            Value2 = Xml.XmlConvert.ToDouble(MyNode.InnerText)
+            Value2 = System.Xml.XmlConvert.ToDouble(MyNode.InnerText)
 
             '''' Operator2
             MyNode = MySourceNode.SelectSingleNode("Operator2")

@@ -30,6 +30,13 @@ Public Class PivotRange
 
     Private mvarImage As Object
     
+    Public Sub New(ByVal MyRowFrom As Integer, ByVal MyRowTo As Integer, ByVal MyColFrom As Integer, ByVal MyColTo As Integer)
+        mvarRowFrom = MyRowFrom
+        mvarRowTo = MyRowTo
+        mvarColFrom = MyColFrom
+        mvarColTo = MyColTo
+    End Sub
+
     ''' <summary>
     ''' Pivot Range Constructor
     ''' </summary>

@@ -74,7 +74,7 @@ Public Class SmartRow
 
 #Region " Public Properties for SmartRow Class "
 
-    Public Property Item(ByVal MyColumnIndex As Integer) As Object
+    Default Public Property Item(ByVal MyColumnIndex As Integer) As Object
         Get
             Return mvarItemArray(MyColumnIndex)
         End Get
@@ -83,7 +83,7 @@ Public Class SmartRow
         End Set
     End Property
 
-    Public Property Item(ByVal MyColumnName As String) As Object
+    Default Public Property Item(ByVal MyColumnName As String) As Object
         Get
             Dim MySmartColumn As SmartColumn
             ' Nothing comes back when there is no table, no columns or no column of this name, as

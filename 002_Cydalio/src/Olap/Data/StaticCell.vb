@@ -79,10 +79,10 @@ Partial Public Class StaticCell
 
         ' Each member is added as its own Clone, so the copy does not share the member list with
         ' this cell.
-        loClone.Members.Clear()
+        loClone.StaticMembers.Clear()
 
-        For Each loMember In Me.Members
-            loClone.Members.Add(loMember.Clone)
+        For Each loMember In Me.StaticMembers
+            loClone.StaticMembers.Add(loMember.Clone)
         Next
 
         Return loClone
@@ -117,6 +117,26 @@ Partial Public Class StaticCell
         Return loBuilder.ToString
     End Function
 
+
+    Private Function BuildValue() As String
+        Return BuildXmlText(VA)
+    End Function
+
+    Private Function BuildConvertedValue() As String
+        Return BuildXmlText(CV)
+    End Function
+
+    ''' <summary>
+    ''' The culture-invariant text of a value, the form ParseString converts back by DT.
+    ''' </summary>
+    Private Shared Function BuildXmlText(ByVal MyValue As Object) As String
+        If MyValue Is Nothing Then Return String.Empty
+        If TypeOf MyValue Is Boolean Then Return XmlConvert.ToString(CBool(MyValue))
+        If TypeOf MyValue Is DateTime Then Return XmlConvert.ToString(CDate(MyValue), XmlDateTimeSerializationMode.Local)
+        If TypeOf MyValue Is Double Then Return XmlConvert.ToString(CDbl(MyValue))
+        If TypeOf MyValue Is IFormattable Then Return CType(MyValue, IFormattable).ToString(Nothing, Globalization.CultureInfo.InvariantCulture)
+        Return CStr(MyValue)
+    End Function
 
     Public Sub ParseString(ByVal MyString As String) Implements IStaticMember.ParseString
 
