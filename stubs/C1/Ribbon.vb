@@ -835,17 +835,24 @@ Namespace C1.Win.C1Ribbon
     ''' <summary>A group of items on a tab: a tool strip with the group's caption beneath.</summary>
     Public Class RibbonGroup
         Inherits RibbonItem
-        Friend ReadOnly Panel As New Panel() With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Padding = New Padding(2)}
-        Friend ReadOnly Strip As New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.Top, .AutoSize = True, .CanOverflow = False}
+        Friend ReadOnly Panel As New Panel() With {.Margin = New Padding(2), .BorderStyle = BorderStyle.FixedSingle}
+        Friend ReadOnly Strip As New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.None, .AutoSize = True, .CanOverflow = False, .Location = Point.Empty}
         Private ReadOnly Caption As New Label() With {.Dock = DockStyle.Bottom, .TextAlign = ContentAlignment.MiddleCenter, .AutoSize = False, .Height = 16}
         Public ReadOnly Property Items As RibbonItemCollection
         Public Event DialogLauncherClick As EventHandler
         Public Sub New()
             MyBase.New(DirectCast(Nothing, ToolStripItem))
-            Items = New RibbonItemCollection(Sub() Items.Fill(Strip.Items)) With {.Owner = Me}
+            Items = New RibbonItemCollection(AddressOf LayoutItems) With {.Owner = Me}
             Panel.Controls.Add(Strip)
             Panel.Controls.Add(Caption)
             AddHandler Caption.DoubleClick, Sub(s, e) RaiseEvent DialogLauncherClick(Me, e)
+            LayoutItems()
+        End Sub
+        ''' <summary>Shows the items on the strip and sizes the group to the strip and its caption.</summary>
+        Private Sub LayoutItems()
+            Items.Fill(Strip.Items)
+            Dim size = Strip.PreferredSize
+            Panel.Size = New Size(Math.Max(size.Width, TextRenderer.MeasureText(Caption.Text, Caption.Font).Width + 8) + 4, size.Height + Caption.Height + 6)
         End Sub
         Private mText As String = ""
         Public Overrides Property Text As String
@@ -855,6 +862,7 @@ Namespace C1.Win.C1Ribbon
             Set(value As String)
                 mText = value
                 Caption.Text = value
+                LayoutItems()
             End Set
         End Property
         Public Property HasLauncherButton As Boolean
