@@ -126,6 +126,11 @@ Namespace C1.Win.C1Command
     ''' <summary>A docking tab: a TabControl whose pages can be closed from a tab's context menu.</summary>
     Public Class C1DockingTab
         Inherits TabControl
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Event TabPageClosing As TabPageCancelEventHandler
         Public Event TabPageClosed As TabPageEventHandler
         Public Event SelectedIndexChanging As SelectedIndexChangingEventHandler
@@ -284,6 +289,11 @@ Namespace C1.Win.C1Command
     ''' <summary>A docking area at a side of the form: a plain docked panel.</summary>
     Public Class C1CommandDock
         Inherits Panel
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Property Id As Integer
         Public Property AutoDockBottom As Boolean
         Public Property AutoDockLeft As Boolean
@@ -295,6 +305,11 @@ Namespace C1.Win.C1Command
     ''' <summary>A navigation bar: its panels are stacked, a button for each selects the panel shown.</summary>
     Public Class C1NavBar
         Inherits Panel
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Event SelectedPanelChanged As EventHandler
         Private ReadOnly mButtons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
         Private mSelected As C1NavBarPanel

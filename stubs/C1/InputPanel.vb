@@ -559,6 +559,11 @@ Namespace C1.Win.C1InputPanel
 
     Public Class InputNumericBox
         Inherits InputComponent
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Event ValueChanged As EventHandler
         Public Sub New()
             MyBase.New(New NumericUpDown() With {.Maximum = Decimal.MaxValue, .Minimum = Decimal.MinValue})

@@ -693,6 +693,11 @@ Namespace C1.Win.C1Preview
     ''' <summary>The preview pane: a PrintPreviewControl showing a print document (a C1PrintDocument or a multi-document).</summary>
     Public Class C1PreviewPane
         Inherits PrintPreviewControl
+        Implements System.ComponentModel.ISupportInitialize
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
         Public Property ZoomMode As ZoomModeEnum = ZoomModeEnum.WholePage
         Public Property MouseMode As MouseModeEnum
         Public Property Continuous As Boolean

@@ -456,10 +456,8 @@ Namespace C1.Win.C1Ribbon
         Private Sub New(strip As ToolStrip)
             MyBase.New(New ToolStripControlHost(strip))
             Me.Strip = strip
-            Items = New RibbonItemCollection(Sub()
-                                                 Items.Fill(strip.Items)
-                                                 StripItem.Size = strip.PreferredSize
-                                             End Sub) With {.Owner = Me}
+            Items = New RibbonItemCollection(Sub() Items.Fill(strip.Items)) With {.Owner = Me}
+            AddHandler strip.SizeChanged, Sub(s, e) StripItem.Size = strip.PreferredSize
         End Sub
     End Class
 
@@ -846,11 +844,16 @@ Namespace C1.Win.C1Ribbon
             Panel.Controls.Add(Strip)
             Panel.Controls.Add(Caption)
             AddHandler Caption.DoubleClick, Sub(s, e) RaiseEvent DialogLauncherClick(Me, e)
+            ' items get their text and images after they are added: follow the strip's size
+            AddHandler Strip.SizeChanged, Sub(s, e) SizeToStrip()
             LayoutItems()
         End Sub
         ''' <summary>Shows the items on the strip and sizes the group to the strip and its caption.</summary>
         Private Sub LayoutItems()
             Items.Fill(Strip.Items)
+            SizeToStrip()
+        End Sub
+        Private Sub SizeToStrip()
             Dim size = Strip.PreferredSize
             Panel.Size = New Size(Math.Max(size.Width, TextRenderer.MeasureText(Caption.Text, Caption.Font).Width + 8) + 4, size.Height + Caption.Height + 6)
         End Sub
