@@ -179,7 +179,7 @@ Partial Public Class AdomdPivotTable
                         ' and the method ends, so the note replaces the value tooltip. With no
                         ' notes, or none under the pointer, control falls out of the Select
                         ' into the StaticCell block below.
-                        tmpNote1 = Me.GetMouseCellNote()
+                        tmpNote1 = Me.GetCellNoteAtMouse()
 
                         If Not tmpNote1 Is Nothing Then
                             tmpSlRect1 = Me.GetCellRect(iRow, iCol)
@@ -201,7 +201,7 @@ Partial Public Class AdomdPivotTable
                             ' Same note handling as for StaticCell, using the notes held by
                             ' Data. With no note here, the Cell block after the Select shows
                             ' the value tooltip.
-                            tmpNote2 = Me.GetMouseCellNote()
+                            tmpNote2 = Me.GetCellNoteAtMouse()
 
                             If Not tmpNote2 Is Nothing Then
                                 tmpSlRect2 = Me.GetCellRect(iRow, iCol)

@@ -290,7 +290,7 @@ Partial Public Class AdomdPivotTable
                                         ' numeric value. The saved text must be a number such
                                         ' as "1"; an enum member name throws
                                         ' InvalidCastException.
-                                        If oHierarchyNode IsNot Nothing AndAlso oHierarchyNode.IsEmpty = False Then oCalculatedMember.Type = CType(oHierarchyNode.InnerText, OlapCalculatedType)
+                                        If oHierarchyNode IsNot Nothing AndAlso oHierarchyNode.IsEmpty = False Then oCalculatedMember.Type = CType(oHierarchyNode.InnerText, CalculatedMemberType)
                                         Dim oOlapPParserObject As New ParserObject(oCalculatedMember)
                                         If oOlapPParserObject.IsEmpty = False Then MyTempMember.Add(oOlapPParserObject)
                                     End If
