@@ -24,8 +24,8 @@ Partial Public Class CommonRoutines
         'initial formating
         mdxText = InputMDXCommand
         mdxText = Trim(mdxText)
-        mdxText = RemoveDuplicateTokens(mdxText, vbCrLf)
-        mdxText = RemoveDuplicateTokens(mdxText, vbTab)
+        mdxText = StripMultipleTokens(mdxText, vbCrLf)
+        mdxText = StripMultipleTokens(mdxText, vbTab)
         ' Escaped closing brackets are swapped for an unusual token here and restored only after
         ' the loop, so the bracket and line splitting below never breaks them apart.
         mdxText = mdxText.Replace("]]", "1CPBRCSCP9")
@@ -67,7 +67,7 @@ Partial Public Class CommonRoutines
         mdxText = ReplaceIfToken(mdxText, "end", "|END|", True)
         mdxText = ReplaceIfToken(mdxText, "when", "WHEN", True)
         mdxText = ReplaceIfToken(mdxText, "then", "THEN", True)
-        mdxText = RemoveDuplicateTokens(mdxText, "|")
+        mdxText = StripMultipleTokens(mdxText, "|")
 
         ' IsSkip starts False, so the loop always runs at least once. It repeats while any output
         ' line ends with "(" but is not "(" alone.
@@ -89,20 +89,20 @@ Partial Public Class CommonRoutines
             ' a break.
             mdxText = Replace(mdxText, vbCr, "", 1, -1, CompareMethod.Text)
             mdxText = Replace(mdxText, vbLf, "|", 1, -1, CompareMethod.Text)
-            mdxText = RemoveDuplicateTokens(mdxText, "|")
+            mdxText = StripMultipleTokens(mdxText, "|")
             'fix the enter characters
             mdxText = Replace(mdxText, "|", vbCrLf, 1, -1, CompareMethod.Text)
-            mdxText = RemoveDuplicateTokens(mdxText, vbCrLf)
-            mdxText = RemoveDuplicateTokens(mdxText, vbCr)
-            mdxText = RemoveDuplicateTokens(mdxText, vbLf)
+            mdxText = StripMultipleTokens(mdxText, vbCrLf)
+            mdxText = StripMultipleTokens(mdxText, vbCr)
+            mdxText = StripMultipleTokens(mdxText, vbLf)
 
             ' Every break is a CRLF by this point, so splitting on CRLF alone catches every line.
             lines = Split(mdxText, vbCrLf)
             For index = LBound(lines) To UBound(lines)
                 'get rid of extra tabs and spacs
-                lines(index) = TrimLeadingToken(lines(index), vbCrLf)
-                lines(index) = TrimLeadingToken(lines(index), vbTab)
-                lines(index) = TrimLeadingToken(lines(index), " ")
+                lines(index) = StripLeadingTokens(lines(index), vbCrLf)
+                lines(index) = StripLeadingTokens(lines(index), vbTab)
+                lines(index) = StripLeadingTokens(lines(index), " ")
                 ' The two-character operators are hidden behind markers first, because the
                 ' single-character spacing below would otherwise turn "<>" into "< >".
                 lines(index) = Replace(lines(index), "<>", " ||different|| ")
@@ -120,11 +120,11 @@ Partial Public Class CommonRoutines
                 lines(index) = ReplaceIfToken(lines(index), ")", vbCrLf & ")" & vbCrLf, True)
                 lines(index) = Replace(lines(index), "{", vbCrLf & "{" & vbCrLf, 1, -1, CompareMethod.Text)
                 lines(index) = Replace(lines(index), "}", vbCrLf & "}" & vbCrLf, 1, -1, CompareMethod.Text)
-                lines(index) = RemoveDuplicateTokens(lines(index), vbCrLf)
+                lines(index) = StripMultipleTokens(lines(index), vbCrLf)
             Next
 
             mdxText = Join(lines, vbCrLf)
-            mdxText = RemoveDuplicateTokens(mdxText, vbCrLf)
+            mdxText = StripMultipleTokens(mdxText, vbCrLf)
 
             'replace on number axis format
             mdxText = ReplaceIfToken(mdxText, "ON COLUMNS", "ON AXIS(0)", True)
@@ -139,16 +139,16 @@ Partial Public Class CommonRoutines
             ' line ends with CRLF.
             mdxText = ""
             For index = LBound(lines) To UBound(lines)
-                lines(index) = TrimLeadingToken(lines(index), vbCrLf)
-                lines(index) = TrimLeadingToken(lines(index), vbCr)
-                lines(index) = TrimLeadingToken(lines(index), vbLf)
-                lines(index) = TrimLeadingToken(lines(index), vbTab)
-                lines(index) = TrimLeadingToken(lines(index), " ")
-                lines(index) = TrimTrailingToken(lines(index), vbCrLf)
-                lines(index) = TrimTrailingToken(lines(index), vbCr)
-                lines(index) = TrimTrailingToken(lines(index), vbLf)
-                lines(index) = TrimTrailingToken(lines(index), vbTab)
-                lines(index) = TrimTrailingToken(lines(index), " ")
+                lines(index) = StripLeadingTokens(lines(index), vbCrLf)
+                lines(index) = StripLeadingTokens(lines(index), vbCr)
+                lines(index) = StripLeadingTokens(lines(index), vbLf)
+                lines(index) = StripLeadingTokens(lines(index), vbTab)
+                lines(index) = StripLeadingTokens(lines(index), " ")
+                lines(index) = StripTrailingTokens(lines(index), vbCrLf)
+                lines(index) = StripTrailingTokens(lines(index), vbCr)
+                lines(index) = StripTrailingTokens(lines(index), vbLf)
+                lines(index) = StripTrailingTokens(lines(index), vbTab)
+                lines(index) = StripTrailingTokens(lines(index), " ")
                 If Len(lines(index)) > 0 Then
                     mdxText = mdxText & lines(index) & vbCrLf
                     'a line still ending with a parenthesis needs another pass
@@ -162,7 +162,7 @@ Partial Public Class CommonRoutines
         ' The bracket token is restored only after the last pass, so no split inside the loop can
         ' reach it.
         mdxText = mdxText.Replace("1CPBRCSCP9", "]]")
-        mdxText = RemoveBlankLines(mdxText)
+        mdxText = RemoveEmptyLines(mdxText)
         mdxText = IndentMdxSyntax(mdxText)
 
         Return mdxText

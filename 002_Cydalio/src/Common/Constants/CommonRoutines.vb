@@ -22,7 +22,7 @@ Partial Public Class CommonRoutines
             ' tested again after a later one has been stripped.
             For MyPosition = 1 To Len(MyTokenToStrip)
                 Do While Left$(MyWorkingString, 1) = Mid$(MyTokenToStrip, MyPosition, 1)
-                    MyWorkingString = CType(Cydalio.Common.IO.FileUtilities.StringRemoveLeftTrimCRLF(MyWorkingString, 2), String)
+                    MyWorkingString = Mid$(MyWorkingString, 2)
                 Loop
             Next MyPosition
         End If
@@ -44,8 +44,8 @@ Partial Public Class CommonRoutines
 
         MyString = MyInputString
 
-        If Cydalio.Common.IO.FileUtilities.StringLengthCRLF(MyInputString) > 0 Then
-            For MyPosition = 1 To Cydalio.Common.IO.FileUtilities.StringLengthCRLF(MyInputString)
+        If Len(MyInputString) > 0 Then
+            For MyPosition = 1 To Len(MyInputString)
             Next MyPosition
         End If
 
@@ -181,15 +181,15 @@ Partial Public Class CommonRoutines
                 ElseIf NewSearchPosition = 1 Then
                     ' The standalone check applies to every candidate, whatever
                     ' FindStandaloneToken says.
-                    If Cydalio.Common.Constants.CommonRoutines.IsStandaloneToken(StringToSearch, TokenToFind, NewSearchPosition) Then
+                    If Cydalio.Common.Constants.CommonRoutines.IsValidToken(StringToSearch, TokenToFind, NewSearchPosition) Then
                         ' At position 1 the prefix is empty, so every count is zero and the
                         ' balance and parity tests pass.
-                        FirstBrace = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "(")
-                        SecondBrace = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), ")")
-                        FirstCurly = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "{")
-                        SecondCurly = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "}")
-                        FirstSquare = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "[")
-                        SecondSquare = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "]")
+                        FirstBrace = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "(")
+                        SecondBrace = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), ")")
+                        FirstCurly = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "{")
+                        SecondCurly = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "}")
+                        FirstSquare = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "[")
+                        SecondSquare = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "]")
 
                         If IgnoreQuotes Then
                             ' Any even count passes the parity test below, so 2 lets quotes play
@@ -197,8 +197,8 @@ Partial Public Class CommonRoutines
                             ApostropheCount = 2
                             QuoteCount = 2
                         Else
-                            ApostropheCount = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "'")
-                            QuoteCount = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), """")
+                            ApostropheCount = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "'")
+                            QuoteCount = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), """")
                         End If
 
                         If FindStandaloneToken Then
@@ -236,20 +236,20 @@ Partial Public Class CommonRoutines
                     End If
 
                 Else
-                    If Cydalio.Common.Constants.CommonRoutines.IsStandaloneToken(StringToSearch, TokenToFind, NewSearchPosition) Then
-                        FirstBrace = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "(")
-                        SecondBrace = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), ")")
-                        FirstCurly = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "{")
-                        SecondCurly = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "}")
-                        FirstSquare = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "[")
-                        SecondSquare = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "]")
+                    If Cydalio.Common.Constants.CommonRoutines.IsValidToken(StringToSearch, TokenToFind, NewSearchPosition) Then
+                        FirstBrace = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "(")
+                        SecondBrace = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), ")")
+                        FirstCurly = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "{")
+                        SecondCurly = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "}")
+                        FirstSquare = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "[")
+                        SecondSquare = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "]")
 
                         If IgnoreQuotes Then
                             ApostropheCount = 2
                             QuoteCount = 2
                         Else
-                            ApostropheCount = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), "'")
-                            QuoteCount = Cydalio.Common.Constants.CommonRoutines.CountInstances(Left$(StringToSearch, NewSearchPosition - 1), """")
+                            ApostropheCount = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), "'")
+                            QuoteCount = Cydalio.Common.Constants.CommonRoutines.CountTokens(Left$(StringToSearch, NewSearchPosition - 1), """")
                         End If
 
                         If FindStandaloneToken Then
