@@ -264,6 +264,7 @@ Namespace C1.C1Excel
         Public Sub Save(stream As Stream, format As FileFormat)
             Dim wb As SS.IWorkbook = If(format = FileFormat.OpenXml, CType(New XSSFWorkbook(), SS.IWorkbook), New HSSFWorkbook())
             Dim styles As New Dictionary(Of XLStyle, SS.ICellStyle)
+            Dim dateStyle As SS.ICellStyle = Nothing
             For Each sheet In Sheets
                 Dim ws = wb.CreateSheet(sheet.Name)
                 ws.DefaultRowHeightInPoints = CSng(sheet.DefaultRowHeight / 20)
@@ -290,6 +291,13 @@ Namespace C1.C1Excel
                                 styles(st) = xs
                             End If
                             xc.CellStyle = xs
+                        ElseIf TypeOf cell.Value Is Date Then
+                            ' a date without a style still reads back as a date
+                            If dateStyle Is Nothing Then
+                                dateStyle = wb.CreateCellStyle()
+                                dateStyle.DataFormat = wb.CreateDataFormat().GetFormat("yyyy-mm-dd hh:mm")
+                            End If
+                            xc.CellStyle = dateStyle
                         End If
                     Next
                 Next

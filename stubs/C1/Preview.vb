@@ -1,7 +1,7 @@
 ' Stand-in for the ComponentOne print document and preview (C1.C1Preview: C1PrintDocument, C1MultiDocument and the render
 ' objects; C1.Win.C1Preview: the preview dialog and pane). A document is a System.Drawing.Printing.PrintDocument: its
-' body's render objects are cut into horizontal slices, laid out on pages between the page header and footer, and
-' printed or previewed through PrintPreviewDialog / PrintPreviewControl.
+' body's render objects are cut into horizontal slices and laid out on pages between the page header and footer; it
+' prints through System.Drawing.Printing, and the preview pane shows the same pages drawn into pictures.
 Imports System.Drawing.Printing
 Imports System.Globalization
 
@@ -532,7 +532,7 @@ Namespace C1.C1Preview
             Pages.Clear()
             Using bmp As New Bitmap(1, 1)
                 Using g = Graphics.FromImage(bmp)
-                    g.PageUnit = GraphicsUnit.Display
+                    g.ScaleTransform(0.96F, 0.96F)
                     Dim current As New List(Of Slice)
                     Dim used As Single = 0
                     Dim all = Body.Slices(g, PageArea(PageLayouts.Default).Width).ToList()
@@ -581,11 +581,17 @@ Namespace C1.C1Preview
             mPrintIndex = 0
         End Sub
 
-        ''' <summary>Prints one page: header at the top margin, the page's slices, footer at the bottom margin.</summary>
+        ''' <summary>Prints one page on the printer's graphics (hundredths of an inch).</summary>
         Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
             MyBase.OnPrintPage(e)
-            Dim g = e.Graphics
-            Dim layout = LayoutFor(mPrintIndex)
+            DrawPage(e.Graphics, mPrintIndex)
+            mPrintIndex += 1
+            e.HasMorePages = mPrintIndex < mPageSlices.Count
+        End Sub
+
+        ''' <summary>Draws a page: header at the top margin, the page's slices, footer at the bottom margin.</summary>
+        Private Sub DrawPage(g As Graphics, index As Integer)
+            Dim layout = LayoutFor(index)
             Dim area = PageArea(layout)
             Dim y = area.Top
             If layout.PageHeader IsNot Nothing Then
@@ -593,8 +599,8 @@ Namespace C1.C1Preview
                 layout.PageHeader.DrawAll(g, New RectangleF(area.Left, y, area.Width, h))
                 y += h
             End If
-            If mPrintIndex < mPageSlices.Count Then
-                For Each s In mPageSlices(mPrintIndex)
+            If index < mPageSlices.Count Then
+                For Each s In mPageSlices(index)
                     s.Draw(g, New RectangleF(area.Left, y, area.Width, s.Height))
                     y += s.Height
                 Next
@@ -603,14 +609,34 @@ Namespace C1.C1Preview
                 Dim h = layout.PageFooter.Measure(g, area.Width)
                 layout.PageFooter.DrawAll(g, New RectangleF(area.Left, area.Bottom - h, area.Width, h))
             End If
-            mPrintIndex += 1
-            e.HasMorePages = mPrintIndex < mPageSlices.Count
         End Sub
+
+        ''' <summary>The pages as pictures at 96 dpi, drawn without a printer (the preview shows these).</summary>
+        Friend Function PageImages() As List(Of Image)
+            If mPageSlices.Count = 0 Then Paginate()
+            Dim list As New List(Of Image)
+            For i = 0 To mPageSlices.Count - 1
+                Dim s = LayoutFor(i).PageSettings
+                Dim w = s.Width.ConvertUnit(UnitTypeEnum.Inch), h = s.Height.ConvertUnit(UnitTypeEnum.Inch)
+                If s.Landscape Then
+                    Dim t = w : w = h : h = t
+                End If
+                Dim bmp As New Bitmap(CInt(w * 96), CInt(h * 96))
+                bmp.SetResolution(96, 96)
+                Using g = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    ' world units are hundredths of an inch, as on a printer
+                    g.ScaleTransform(0.96F, 0.96F)
+                    DrawPage(g, i)
+                End Using
+                list.Add(bmp)
+            Next
+            Return list
+        End Function
 
         ''' <summary>Shows the document in the print preview dialog.</summary>
         Public Sub Preview()
-            If mPageSlices.Count = 0 Then Paginate()
-            Using dlg As New PrintPreviewDialog() With {.Document = Me, .Width = 900, .Height = 700}
+            Using dlg As New C1.Win.C1Preview.C1PrintPreviewDialog() With {.Document = Me}
                 dlg.ShowDialog()
             End Using
         End Sub
@@ -644,7 +670,7 @@ Namespace C1.C1Preview
             End If
         End Sub
         Public Sub Preview()
-            Using dlg As New PrintPreviewDialog() With {.Document = Me, .Width = 900, .Height = 700}
+            Using dlg As New C1.Win.C1Preview.C1PrintPreviewDialog() With {.Document = Me}
                 dlg.ShowDialog()
             End Using
         End Sub
@@ -690,17 +716,19 @@ Namespace C1.Win.C1Preview
         All = 524287
     End Enum
 
-    ''' <summary>The preview pane: a PrintPreviewControl showing a print document (a C1PrintDocument or a multi-document).</summary>
+    ''' <summary>The preview pane: shows the pages of a C1PrintDocument or C1MultiDocument as the document draws them
+    ''' (no printer needed), so many a row, scaled by the zoom.</summary>
     Public Class C1PreviewPane
-        Inherits PrintPreviewControl
+        Inherits Panel
         Implements System.ComponentModel.ISupportInitialize
-        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
-        End Sub
-        Public Property ZoomMode As ZoomModeEnum = ZoomModeEnum.WholePage
+        Private mDocument As Object
+        Private mImages As New List(Of Image)
+        Private mZoomMode As ZoomModeEnum = ZoomModeEnum.WholePage
+        Private mZoom As Double = 1
+        Private mPageLayout As PageLayoutEnum
+        Private mColumns As Integer = 1
         Public Property MouseMode As MouseModeEnum
-        Public Property Continuous As Boolean
+        Public Property Continuous As Boolean = True
         Public Property MinZoomFactor As Double = 0.1
         Public Property MaxZoomFactor As Double = 10
         Public Property FixedLayout As Boolean
@@ -709,16 +737,82 @@ Namespace C1.Win.C1Preview
         Public ReadOnly Property History As New List(Of Object)
         Public Property CurrentHistoryEntry As Object
         Public Property PageSettings As PageSettings = New PageSettings()
-        Private mPageLayout As PageLayoutEnum
+        Public Property Rows As Integer = 1
+        Public Property StartPageIndex As Integer
 
-        Public Shadows Property Document As Object
+        Public Sub New()
+            AutoScroll = True
+            BackColor = SystemColors.AppWorkspace
+            DoubleBuffered = True
+        End Sub
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
+
+        Public Property Document As Object
             Get
-                Return MyBase.Document
+                Return mDocument
             End Get
             Set(value As Object)
-                MyBase.Document = TryCast(value, PrintDocument)
+                mDocument = value
+                RefreshPreview()
             End Set
         End Property
+
+        ''' <summary>Draws the document's pages again.</summary>
+        Public Sub RefreshPreview()
+            mImages.Clear()
+            Dim d = TryCast(mDocument, C1.C1Preview.C1PrintDocument)
+            If d IsNot Nothing Then mImages = d.PageImages()
+            Dim m = TryCast(mDocument, C1.C1Preview.C1MultiDocument)
+            If m IsNot Nothing Then mImages = m.Items.SelectMany(Function(x) x.PageImages()).ToList()
+            LayoutPages()
+        End Sub
+
+        Public ReadOnly Property Pages As List(Of Image)
+            Get
+                Return mImages
+            End Get
+        End Property
+
+        Public Property ZoomMode As ZoomModeEnum
+            Get
+                Return mZoomMode
+            End Get
+            Set(value As ZoomModeEnum)
+                mZoomMode = value
+                LayoutPages()
+            End Set
+        End Property
+
+        ''' <summary>The scale the pages are shown at (1 = actual size).</summary>
+        Public Property ZoomFactor As Double
+            Get
+                If mImages.Count = 0 Then Return mZoom
+                Dim first = mImages(0)
+                Select Case mZoomMode
+                    Case ZoomModeEnum.ActualSize : Return 1
+                    Case ZoomModeEnum.PageWidth : Return Math.Max(MinZoomFactor, (ClientSize.Width - 20) / (first.Width * mColumns + 10.0 * (mColumns - 1)))
+                    Case ZoomModeEnum.WholePage : Return Math.Max(MinZoomFactor, Math.Min((ClientSize.Width - 20) / (first.Width * mColumns + 10.0 * (mColumns - 1)), (ClientSize.Height - 20) / CDbl(first.Height)))
+                    Case Else : Return mZoom
+                End Select
+            End Get
+            Set(value As Double)
+                mZoom = Math.Max(MinZoomFactor, Math.Min(MaxZoomFactor, value))
+                mZoomMode = ZoomModeEnum.Custom
+                LayoutPages()
+            End Set
+        End Property
+
+        Public Sub ZoomIn()
+            ZoomFactor = ZoomFactor * 1.25
+        End Sub
+
+        Public Sub ZoomOut()
+            ZoomFactor = ZoomFactor / 1.25
+        End Sub
 
         Public Property PageLayout As PageLayoutEnum
             Get
@@ -727,21 +821,32 @@ Namespace C1.Win.C1Preview
             Set(value As PageLayoutEnum)
                 mPageLayout = value
                 Select Case value
-                    Case PageLayoutEnum.TwoPages : Columns = 2 : Rows = 1
-                    Case PageLayoutEnum.FourPages : Columns = 2 : Rows = 2
-                    Case PageLayoutEnum.EightPages : Columns = 4 : Rows = 2
-                    Case PageLayoutEnum.TwelvePages : Columns = 4 : Rows = 3
-                    Case Else : Columns = 1 : Rows = 1
+                    Case PageLayoutEnum.TwoPages : mColumns = 2 : Rows = 1
+                    Case PageLayoutEnum.FourPages : mColumns = 2 : Rows = 2
+                    Case PageLayoutEnum.EightPages : mColumns = 4 : Rows = 2
+                    Case PageLayoutEnum.TwelvePages : mColumns = 4 : Rows = 3
+                    Case Else : mColumns = 1 : Rows = 1
                 End Select
+                LayoutPages()
+            End Set
+        End Property
+
+        Public Property Cols As Integer
+            Get
+                Return mColumns
+            End Get
+            Set(value As Integer)
+                mColumns = Math.Max(1, value)
+                LayoutPages()
             End Set
         End Property
 
         Public Property PageColumns As Integer
             Get
-                Return Columns
+                Return Cols
             End Get
             Set(value As Integer)
-                Columns = value
+                Cols = value
             End Set
         End Property
 
@@ -754,51 +859,81 @@ Namespace C1.Win.C1Preview
             End Set
         End Property
 
-        Public Property Cols As Integer
-            Get
-                Return Columns
-            End Get
-            Set(value As Integer)
-                Columns = value
-            End Set
-        End Property
-
-        Public Property StartPageIndex As Integer
-            Get
-                Return StartPage
-            End Get
-            Set(value As Integer)
-                StartPage = value
-            End Set
-        End Property
-
         Public Property StartPageIdx As Integer
             Get
-                Return StartPage
+                Return StartPageIndex
             End Get
             Set(value As Integer)
-                StartPage = value
+                StartPageIndex = value
+                Dim z = ZoomFactor
+                If mImages.Count > 0 Then AutoScrollPosition = New Point(0, CInt((value \ mColumns) * (mImages(0).Height * z + 10)))
             End Set
         End Property
 
-        Public Property ZoomFactor As Double
-            Get
-                Return Zoom
-            End Get
-            Set(value As Double)
-                Zoom = value
-                ZoomMode = ZoomModeEnum.Custom
-            End Set
-        End Property
+        Private Sub LayoutPages()
+            If mImages.Count = 0 Then
+                AutoScrollMinSize = Size.Empty
+            Else
+                Dim z = ZoomFactor
+                Dim rowsNeeded = (mImages.Count + mColumns - 1) \ mColumns
+                AutoScrollMinSize = New Size(CInt(mColumns * (mImages(0).Width * z + 10)) + 10, CInt(rowsNeeded * (mImages(0).Height * z + 10)) + 10)
+            End If
+            Invalidate()
+        End Sub
 
-        Public ReadOnly Property Pages As List(Of C1.C1Preview.C1Page)
-            Get
-                Dim d = TryCast(Document, C1.C1Preview.C1PrintDocument)
-                Return If(d Is Nothing, New List(Of C1.C1Preview.C1Page), d.Pages)
-            End Get
-        End Property
+        Protected Overrides Sub OnResize(e As EventArgs)
+            MyBase.OnResize(e)
+            LayoutPages()
+        End Sub
 
-        ''' <summary>Groups layout changes of the pane (kept for the program's Using blocks).</summary>
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If mImages.Count = 0 Then Return
+            Dim z = ZoomFactor
+            For i = 0 To mImages.Count - 1
+                Dim img = mImages(i)
+                Dim x = 10 + (i Mod mColumns) * CInt(img.Width * z + 10) + AutoScrollPosition.X
+                Dim y = 10 + (i \ mColumns) * CInt(img.Height * z + 10) + AutoScrollPosition.Y
+                Dim r As New Rectangle(x, y, CInt(img.Width * z), CInt(img.Height * z))
+                If Not r.IntersectsWith(e.ClipRectangle) Then Continue For
+                e.Graphics.DrawImage(img, r)
+                e.Graphics.DrawRectangle(Pens.Black, r)
+            Next
+        End Sub
+
+        ''' <summary>Prints the document on the printer the user picks.</summary>
+        Public Sub Print()
+            Dim d = TryCast(mDocument, PrintDocument)
+            If d Is Nothing Then Return
+            Using dlg As New PrintDialog() With {.Document = d, .UseEXDialog = True}
+                If dlg.ShowDialog(FindForm()) = DialogResult.OK Then d.Print()
+            End Using
+        End Sub
+
+        Public Sub PageSetup()
+            Dim d = TryCast(mDocument, PrintDocument)
+            If d Is Nothing Then Return
+            Using dlg As New PageSetupDialog() With {.Document = d}
+                If dlg.ShowDialog(FindForm()) = DialogResult.OK Then RefreshPreview()
+            End Using
+        End Sub
+
+        ''' <summary>Saves the pages as pictures: page 1 in the file named, the others numbered beside it.</summary>
+        Public Sub SaveDocument()
+            Using dlg As New SaveFileDialog() With {.Filter = "PNG images (*.png)|*.png"}
+                If dlg.ShowDialog(FindForm()) <> DialogResult.OK Then Return
+                For i = 0 To mImages.Count - 1
+                    Dim name = If(i = 0, dlg.FileName, IO.Path.Combine(IO.Path.GetDirectoryName(dlg.FileName), IO.Path.GetFileNameWithoutExtension(dlg.FileName) & "_" & (i + 1) & ".png"))
+                    mImages(i).Save(name, Imaging.ImageFormat.Png)
+                Next
+            End Using
+        End Sub
+
+        Public Sub ExportDocument()
+            SaveDocument()
+        End Sub
+
+        ''' <summary>Groups layout changes of the pane: the pages are laid out once at its end.</summary>
         Public Class LayoutSection
             Implements IDisposable
             Private ReadOnly mPane As C1PreviewPane
@@ -808,7 +943,7 @@ Namespace C1.Win.C1Preview
             End Sub
             Public Sub Dispose() Implements IDisposable.Dispose
                 mPane.ResumeLayout()
-                mPane.InvalidatePreview()
+                mPane.LayoutPages()
             End Sub
         End Class
     End Class
@@ -829,7 +964,7 @@ Namespace C1.Win.C1Preview
         Public Property PreviewPane As C1PreviewPane
     End Class
 
-    ''' <summary>The preview dialog: a Form around a C1PreviewPane.</summary>
+    ''' <summary>The preview dialog: a Form with a tool strip (print, zoom) over a C1PreviewPane.</summary>
     Public Class C1PrintPreviewDialog
         Inherits Form
         Public ReadOnly Property PreviewPane As New C1PreviewPane() With {.Dock = DockStyle.Fill}
@@ -837,7 +972,13 @@ Namespace C1.Win.C1Preview
             Text = "Print Preview"
             Width = 900
             Height = 700
+            Dim bar As New ToolStrip()
+            bar.Items.Add("Print", Nothing, Sub(s, e) PreviewPane.Print())
+            bar.Items.Add("Zoom in", Nothing, Sub(s, e) PreviewPane.ZoomIn())
+            bar.Items.Add("Zoom out", Nothing, Sub(s, e) PreviewPane.ZoomOut())
+            bar.Items.Add("Whole page", Nothing, Sub(s, e) PreviewPane.ZoomMode = ZoomModeEnum.WholePage)
             Controls.Add(PreviewPane)
+            Controls.Add(bar)
         End Sub
         Public Property Document As Object
             Get
