@@ -37,7 +37,7 @@ Partial Public MustInherit Class CVReportSheet
             ' Loads the chain only when it is empty, so a chain already loaded is used as it
             ' is.
             If Me.CascadePanels.Count <= 0 Then
-                Me.LoadCascadePanels()
+                Me.PrepareCascadePanels()
             End If
             If Me.CascadePanels.Count > 0 Then
                 For MyIndex = 0 To Me.CascadePanels.Count - 1
@@ -60,7 +60,7 @@ Partial Public MustInherit Class CVReportSheet
             ByVal MySource As SmartPanel) As CascadePanels
         Get
             ' Loads the chain on every call, whether or not it is already filled.
-            Me.LoadCascadePanels()
+            Me.PrepareCascadePanels()
 
             Dim MyIntermediate As CascadePanels = _
                     Me.NextCascadePanels(MySource)

@@ -587,7 +587,7 @@ Partial Public MustInherit Class CVReportSheet
 
                             ' 2D charts use the document's "DEFAULT" graph setting, while 3D
                             ' charts start from a new PivotGraph3DSetting.
-                            tmpGraphSetting = CType(Me.GraphSettings.Item("DEFAULT"), Cydalio.Common.Graph.PivotGraphSetting)
+                            tmpGraphSetting = CType(Me.PivotGraphSettings.Item("DEFAULT"), Cydalio.Common.Graph.PivotGraphSetting)
 
                             tmpGraph2 = CType(tmpdxp3.CreateGraph(tmpGraphSetting, cubevMeasure, Nothing), PivotGraph)
 

@@ -577,7 +577,7 @@ Partial Public MustInherit Class CVReportSheet
                             objMeasures.Add(objMeasure)
                             ' 2D graphs always use the "DEFAULT" entry of GraphSettings. The
                             ' 3D branch below creates a new setting instead.
-                            Dim objSetting As Cydalio.Common.Graph.PivotGraphSetting = Me.GraphSettings.Item("DEFAULT")
+                            Dim objSetting As Cydalio.Common.Graph.PivotGraphSetting = Me.PivotGraphSettings.Item("DEFAULT")
                             Dim objSource As PivotGraph = New PivotGraph(objTable, objSetting, objMeasures, Nothing)
                             If objSource IsNot Nothing Then
                                 objSource.ImageList16 = Me.ImageList16

@@ -124,7 +124,7 @@ Partial Public MustInherit Class CVReportSheet
             ' Type checks are exact, so a subclass of a listed type matches no case. Any unlisted
             ' type is ignored without error.
             Case MyDataObject.GetType Is GetType(Cydalio.Solutions.DataSource)
-                DropDataSource(CType(MyDataObject, Cydalio.Solutions.DataSource))
+                DropItemOnCurrentPanel(CType(MyDataObject, Cydalio.Solutions.DataSource))
             Case MyDataObject.GetType Is GetType(Cydalio.Solutions.SolutionFile)
                 ' Reads the field, not CurrentPanel, so the first-panel fallback does not apply
                 ' here. A solution file is only loaded into a panel that has no child controls
@@ -180,24 +180,24 @@ Partial Public MustInherit Class CVReportSheet
                         Next
                     Next
                 ElseIf PanelCount > 1 Then
-                    DropSolutionFile(File)
+                    DropItemOnCurrentPanel(File)
                 End If
             Case MyDataObject.GetType Is GetType(Cydalio.Win.Controls.SmartPanel)
-                DropSmartPanel(CType(MyDataObject, Cydalio.Win.Controls.SmartPanel))
+                DropItemOnCurrentPanel(CType(MyDataObject, Cydalio.Win.Controls.SmartPanel))
             Case MyDataObject.GetType Is GetType(SQLTable)
-                DropSQLTable(CType(MyDataObject, SQLTable))
+                DropItemOnCurrentPanel(CType(MyDataObject, SQLTable))
             Case MyDataObject.GetType Is GetType(DAXTable)
-                DropDAXTable(CType(MyDataObject, DAXTable))
+                DropItemOnCurrentPanel(CType(MyDataObject, DAXTable))
             Case MyDataObject.GetType Is GetType(AdomdPivotTable)
-                DropAdomdPivotTable(CType(MyDataObject, AdomdPivotTable))
+                DropItemOnCurrentPanel(CType(MyDataObject, AdomdPivotTable))
             Case MyDataObject.GetType Is GetType(Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl)
-                DropSegmentationControl(CType(MyDataObject, Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl))
+                DropItemOnCurrentPanel(CType(MyDataObject, Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl))
             Case MyDataObject.GetType Is GetType(WebBrowserSource)
-                DropWebBrowserSource(CType(MyDataObject, WebBrowserSource))
+                DropItemOnCurrentPanel(CType(MyDataObject, WebBrowserSource))
             Case MyDataObject.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report)
-                DropSSRSReport(CType(MyDataObject, Cydalio.ReportingServices.ObjectModel.Report))
+                DropItemOnCurrentPanel(CType(MyDataObject, Cydalio.ReportingServices.ObjectModel.Report))
             Case MyDataObject.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
-                DropParserBuilder(CType(MyDataObject, Cydalio.OlapParser.ParserBuilder))
+                DropItemOnCurrentPanel(CType(MyDataObject, Cydalio.OlapParser.ParserBuilder))
         End Select
 
     End Sub

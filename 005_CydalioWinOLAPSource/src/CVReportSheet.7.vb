@@ -60,7 +60,7 @@ Partial Public MustInherit Class CVReportSheet
                             ' only after the wait loop has seen the query complete. Listeners
                             ' therefore see a bracketed run.
                             Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                            mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentPivotTable), mvarCurrentPanel)
+                            mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                             ' BeginInvoke queues the executor on this control's UI thread, so
                             ' it only runs when messages are pumped. DoEvents pumps them, and
@@ -110,7 +110,7 @@ Partial Public MustInherit Class CVReportSheet
 
                             If mvarCurrentPanel.Controls(0).GetType() Is GetType(AdomdPivotTable) Then
                                 Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                                mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentSmartTable), mvarCurrentPanel)
+                                mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                                 Do While Not mResult.IsCompleted
                                     Application.DoEvents()
@@ -396,7 +396,7 @@ Partial Public MustInherit Class CVReportSheet
                 ' check covers a clone that returned Nothing.
                 If mvarCurrentPanel.Controls.Count > 0 AndAlso mvarCurrentPanel.Controls(0).GetType() Is GetType(SQLTable) Then
                     Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentSQLTable), mvarCurrentPanel)
+                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
@@ -428,7 +428,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 If mvarCurrentPanel.Controls.Count > 0 AndAlso mvarCurrentPanel.Controls(0).GetType() Is GetType(AdomdSegmentationControl) Then
                     Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentSegmentation), mvarCurrentPanel)
+                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
@@ -459,7 +459,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 If mvarCurrentPanel.Controls.Count > 0 AndAlso mvarCurrentPanel.Controls(0).GetType() Is GetType(AdomdRankTrendTable) Then
                     Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentRankTrendTable), mvarCurrentPanel)
+                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
@@ -490,7 +490,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 If mvarCurrentPanel.Controls.Count > 0 AndAlso mvarCurrentPanel.Controls(0).GetType() Is GetType(WebBrowserSource) Then
                     Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentWebBrowser), mvarCurrentPanel)
+                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
@@ -518,7 +518,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 If mvarCurrentPanel.Controls.Count > 0 AndAlso mvarCurrentPanel.Controls(0).GetType() Is GetType(ReportViewerSource) Then
                     Me.OnDocumentEvent(CVDocumentEvents.Executing, Nothing)
-                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteDropToCurrentReportViewer), mvarCurrentPanel)
+                    mResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), mvarCurrentPanel)
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
