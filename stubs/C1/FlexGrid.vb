@@ -967,12 +967,14 @@ Namespace C1.Win.C1FlexGrid
                 Return mItems.Count
             End Get
             Set(value As Integer)
+                mGrid.BeginUpdate()
                 While mItems.Count < value
                     Insert(mItems.Count)
                 End While
                 While mItems.Count > value
                     RemoveAt(mItems.Count - 1)
                 End While
+                mGrid.EndUpdate()
             End Set
         End Property
 
@@ -1792,20 +1794,21 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>The cell at a point of the client area: (row, col), -1 where none.</summary>
         Public Function HitTest(x As Integer, y As Integer) As HitTestInfo
-            Dim row = -1, col = -1
-            For r = 0 To Rows.Count - 1
-                Dim h = Rows(r).HeightDisplay
-                If h = 0 Then Continue For
-                Dim t = RowTop(r)
-                If y >= t AndAlso y < t + h Then row = r : Exit For
+            Return New HitTestInfo(IndexAt(y, Rows.Count, Rows.Fixed + Rows.Frozen, AutoScrollPosition.Y, Function(i) Rows(i).HeightDisplay),
+                                   IndexAt(x, Cols.Count, Cols.Fixed + Cols.Frozen, AutoScrollPosition.X, AddressOf ColWidth), x, y)
+        End Function
+
+        ''' <summary>The row or column covering a coordinate; the first frozen ones don't scroll. -1 where none.</summary>
+        Private Shared Function IndexAt(pos As Integer, count As Integer, frozen As Integer, scroll As Integer, size As Func(Of Integer, Integer)) As Integer
+            Dim start = 0
+            For i = 0 To count - 1
+                If i = frozen Then start += scroll
+                Dim s = size(i)
+                If s > 0 AndAlso pos >= start AndAlso pos < start + s Then Return i
+                start += s
+                If i >= frozen AndAlso start > pos Then Exit For
             Next
-            For c = 0 To Cols.Count - 1
-                Dim w = ColWidth(c)
-                If w = 0 Then Continue For
-                Dim l = ColLeft(c)
-                If x >= l AndAlso x < l + w Then col = c : Exit For
-            Next
-            Return New HitTestInfo(row, col, x, y)
+            Return -1
         End Function
 
         Public Function HitTest(p As Point) As HitTestInfo
@@ -1875,23 +1878,27 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub PaintBlock(g As Graphics, row1 As Integer, row2 As Integer, col1 As Integer, col2 As Integer)
             Dim done As New HashSet(Of Long)
+            If row1 >= Rows.Count OrElse col1 >= Cols.Count Then Return
+            Dim top = RowTop(row1)
+            Dim left0 = ColLeft(col1)
             For r = row1 To Math.Min(row2, Rows.Count - 1)
                 Dim h = Rows(r).HeightDisplay
+                top += h
                 If h = 0 Then Continue For
-                Dim top = RowTop(r)
-                If top > ClientSize.Height Then Exit For
-                If top + h < 0 Then Continue For
+                If top - h > ClientSize.Height Then Exit For
+                If top < 0 Then Continue For
+                Dim left = left0
                 For c = col1 To Math.Min(col2, Cols.Count - 1)
                     Dim w = ColWidth(c)
+                    left += w
                     If w = 0 Then Continue For
-                    Dim left = ColLeft(c)
-                    If left > ClientSize.Width Then Exit For
-                    If left + w < 0 Then Continue For
+                    If left - w > ClientSize.Width Then Exit For
+                    If left < 0 Then Continue For
                     Dim rg = GetMergedRange(r, c)
                     If Not done.Add(CLng(rg.r1) << 32 Or rg.c1) Then Continue For
                     Dim rect As Rectangle
                     If rg.IsSingleCell Then
-                        rect = New Rectangle(left, top, w, h)
+                        rect = New Rectangle(left - w, top - h, w, h)
                     Else
                         Dim r2 = GetCellRect(rg.r2, rg.c2)
                         Dim r1 = GetCellRect(rg.r1, rg.c1)
