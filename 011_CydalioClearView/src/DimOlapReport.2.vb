@@ -9,7 +9,7 @@ Partial Public Class DimOlapReport
     ''' removing what is already there. The four Add To items are reused on every call, which is why
     ''' their sub menus are cleared before being refilled.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, ByVal MyDimension As Connectors.Olap.Dimension)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, ByVal MyDimension As Connectors.Olap.Dimension)
         Dim MenuItem As ToolStripMenuItem
         Dim IndexColumn As Olap.Data.PivotAxisIndex
         Dim IndexSubcube As Olap.Data.PivotAxisIndex

@@ -14,7 +14,7 @@ Partial Public Class DimOlapReport
     ''' Adds the four placement entries for MyHierarchy to PopupMenu and fills their drop-downs.
     ''' Null hierarchy or builder leaves the menu unchanged.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder, ByVal MyHierarchy As Hierarchy)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder, ByVal MyHierarchy As Hierarchy)
         Dim lGroupOfMenuItems As ToolStripMenuItem
         Dim lAxisIndexOfMyHierarchy As Cydalio.Olap.Data.PivotAxisIndex
         Dim lSubcubeIndexOfMyHierarchy As Cydalio.Olap.Data.PivotAxisIndex

@@ -29,7 +29,7 @@ Partial Public Class DimOlapReport
 #Region "Popup Menu"
 
     ' Updated as of 2.9 for visibility and enable status of several items of popup menu
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, _
                                         ByVal MyLevel As Level)
         ' Fills the shared popup menu for one level: the four axis items with their submenus, then
         ' Find and Refresh. Does nothing if the level or builder is missing.

@@ -8,7 +8,7 @@ Partial Public Class DimOlapReport
 
 #Region " query result popup menu "
 
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As Connectors.Olap.Member)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As Connectors.Olap.Member)
         ' A Nothing member means the menu is built for the current member, and a separator then
         ' divides it from the items already in the menu.
         Dim bCurrentMember As Boolean = MyMember Is Nothing

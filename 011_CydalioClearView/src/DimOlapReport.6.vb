@@ -19,7 +19,7 @@ Partial Public Class DimOlapReport
     ''' Overload for measure groups. A null group or builder returns before anything is added,
     ''' so the popup is left unchanged.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As MeasureGroup)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As MeasureGroup)
         Dim MyMenu As ToolStripMenuItem
         Dim MyAxis As PivotAxisIndex
 
@@ -97,7 +97,7 @@ Partial Public Class DimOlapReport
     ''' <summary>
     ''' Overload for measures. A measure can also go to the filter and the subcube.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As Measure)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As Measure)
         Dim MyMenu As ToolStripMenuItem
         Dim MyAxis As PivotAxisIndex, MyAttributeAxis As PivotAxisIndex
 
@@ -174,7 +174,7 @@ Partial Public Class DimOlapReport
     ''' Overload for the calculated-member set. It offers no axis placement, only create and
     ''' refresh.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As CalculatedMembers)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As CalculatedMembers)
         Dim MyMenu As ToolStripMenuItem
 
         If MyMember Is Nothing Then

@@ -21,7 +21,7 @@ Partial Public Class DimOlapReport
     ''' Builds the popup for a calculated member: Add To rows, columns and filter, then Edit and
     ''' Delete. Nothing is added when the member or the parser builder is Nothing.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
                 ByVal MyMember As Connectors.Olap.CalculatedMember)
         Dim MySubMenu As ToolStripMenuItem
         Dim CurrentAxis As Olap.Data.PivotAxisIndex
@@ -89,7 +89,7 @@ Partial Public Class DimOlapReport
     ''' Builds the popup for the calculated-sets folder: only New Calculated Set and Refresh, with
     ''' no axis entries.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
                                                 ByVal MyMember As Connectors.Olap.CalculatedSets)
         Dim MySubMenu As ToolStripMenuItem
         If MyMember Is Nothing Then Return
@@ -112,7 +112,7 @@ Partial Public Class DimOlapReport
     ''' Same as the calculated-member menu plus a sub-cube entry. Edit goes to OnMenuEditSet rather
     ''' than OnMenuEditMember.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
                                                   ByVal MyMember As Connectors.Olap.CalculatedSet)
         Dim MySubMenu As ToolStripMenuItem
         Dim CurrentAxis As Olap.Data.PivotAxisIndex
@@ -183,7 +183,7 @@ Partial Public Class DimOlapReport
         PopupMenu.Items.Add(MySubMenu)
     End Sub
 
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
                                                 ByVal MyMember As Connectors.Olap.LevelProperty)
         If MyMember Is Nothing Then Return
         If MyParserBuilder Is Nothing Then Return
@@ -192,7 +192,7 @@ Partial Public Class DimOlapReport
     ''' <summary>
     ''' Builds the popup for the named-set groups folder: only New Named Set and Refresh.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As OlapParser.ParserBuilder, _
                                                 ByVal MyMember As Connectors.Olap.NamedSetGroups)
         Dim MySubMenu As ToolStripMenuItem
         If MyMember Is Nothing Then Return

@@ -12,7 +12,7 @@ Partial Public Class DimOlapReport
 
 #Region "Context popup menu for legends members"
 
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As NamedSetGroup)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As NamedSetGroup)
 
         ' Only groups of type Sets get a menu. Other groups add nothing.
         If MyMember Is Nothing OrElse MyParserBuilder Is Nothing OrElse MyMember.GroupType <> NamedSetGroupEnum.Sets Then Exit Sub
@@ -48,7 +48,7 @@ Partial Public Class DimOlapReport
 
 #Region "Context popup menu for Named Sets"
 
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As NamedSet)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As NamedSet)
 
         Dim h As Hierarchy
         Dim axisIndex As PivotAxisIndex
@@ -138,7 +138,7 @@ Partial Public Class DimOlapReport
 
 #Region "Context popup menu for KPI"
 
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As KPIs)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As KPIs)
 
         If MyMember Is Nothing OrElse MyParserBuilder Is Nothing Then Exit Sub
 
@@ -154,7 +154,7 @@ Partial Public Class DimOlapReport
     ''' <summary>
     ''' A KPI group adds no menu items.
     ''' </summary>
-    Private Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As KPIGroup)
+    Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As KPIGroup)
 
         If MyMember Is Nothing OrElse MyParserBuilder Is Nothing Then Exit Sub
 

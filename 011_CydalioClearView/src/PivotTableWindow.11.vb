@@ -272,19 +272,5 @@ Partial Public Class PivotTableWindow
 
     End Sub
 
-    Private Sub UpdateDistribution()
-
-        ' A missing selection also clears the pane's RunDistribution flag.
-        ContextRibbonControlActivePane().RunDistribution = RSBDistributionSelected.Tag IsNot Nothing
-
-        If ContextRibbonControlActivePane().RunDistribution Then
-            ' The run must finish before Calculate, and Refresh comes last so it shows the
-            ' recalculated values.
-            SegmentationController.RunDistribution(ContextRibbonControlActivePane())
-            ContextRibbonControlActivePane().Calculate()
-            ContextRibbonControlActivePane().Refresh()
-        End If
-
-    End Sub
 
 End Class

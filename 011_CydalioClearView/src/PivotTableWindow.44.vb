@@ -23,55 +23,9 @@ Partial Public Class PivotTableWindow
 
 #Region "Distribution Methods"
 
-    Private Sub PrepareLowAreaMenus()
-        ' Without access the method stops here, so the item keeps its current state and no popup
-        ' handler is added.
-        If IsMenuAccessibleAt(Constants.ComponentCodeEnum.PVT_ACTN_DISTR_ANALY_FLG) = False Then Exit Sub
-        Me.mmDistributionAnalysis.ReadOnly = False
-        If Me.PivotTable.SelectedDataMeasure IsNot Nothing Then
-            Me.mmDistributionAnalysis.Enabled = True
-        Else
-            Me.mmDistributionAnalysis.Enabled = False
-        End If
 
-        ' Hooks this method to the item's popup so the enabled state is checked again, against the
-        ' current selected measure, each time the popup opens.
-        AddHandler Me.mmDistributionAnalysis.GetPopup(1).Popup, AddressOf PrepareLowAreaMenus
-    End Sub
 
-    Private Sub PrepareHighAreaMenus()
-        If IsMenuAccessibleAt(Constants.ComponentCodeEnum.PVT_ACTN_DISTR_ANALY_FLG) = False Then Exit Sub
-        Me.mrDistributionAnalysis.ReadOnly = False
-        If Me.PivotTable.SelectedDataMeasure IsNot Nothing Then
-            Me.mrDistributionAnalysis.Enabled = True
-        Else
-            Me.mrDistributionAnalysis.Enabled = False
-        End If
 
-        AddHandler Me.mrDistributionAnalysis.GetPopup(1).Popup, AddressOf PrepareHighAreaMenus
-    End Sub
-
-    Private Sub PrepareReferencePointMenus()
-        If IsMenuAccessibleAt(Constants.ComponentCodeEnum.PVT_ACTN_DISTR_ANALY_FLG) = False Then Exit Sub
-        Me.mrReferencePoint.ReadOnly = False
-        If Me.PivotTable.SelectedDataMeasure IsNot Nothing Then
-            Me.mrReferencePoint.Enabled = True
-        Else
-            Me.mrReferencePoint.Enabled = False
-        End If
-        AddHandler Me.mrReferencePoint.GetPopup(1).Popup, AddressOf PrepareReferencePointMenus
-    End Sub
-
-    ''' <summary>
-    ''' Does nothing when there is no pivot table or no selected measure.
-    ''' </summary>
-    Private Sub InitialiseDistibutionMenus(ByVal MyRunDistribution As Boolean)
-        If Me.PivotTable IsNot Nothing Then
-            Dim mdat As PivotMeasure = Me.PivotTable.SelectedDataMeasure
-            If mdat Is Nothing Then Exit Sub
-            Me.InitialiseDistibutionMenus(mdat.DistributionAnalysis, MyRunDistribution)
-        End If
-    End Sub
 
     Private Sub UpdateDistribution()
 

@@ -22,51 +22,13 @@ Partial Public Class PivotTableWindow
 
 #Region "IDistributionAnalysisEvents Interface Wrapper"
 
-    Private Sub InitialiseDistribution()
-
-        ' Distribution analysis needs a selected measure.
-        ButtonDistribution.Enabled = CurrentOLAPControl.IsMeasureSelected
-
-        If CurrentOLAPControl.DistributionAnalysis IsNot Nothing Then
-
-            With CurrentOLAPControl.DistributionAnalysis
-
-
-                DistributionRangeDataAndColors = Nothing 'Make sure the data will be fetched again.
-
-            End With
-
-        End If
-
-    End Sub
 
 #End Region
 
 #Region "IPivotTableEvents Interface Wrapper"
 
 
-    Private Sub PreparePivotOptionsMenus()
 
-        ' With no current OLAP control, the ribbon options keep their previous state.
-        If Not CurrentOLAPControl Is Nothing Then
-
-            InitialisePivotOptionsMenus(CurrentOLAPControl)
-
-        End If
-
-    End Sub
-
-    Private Sub InitialisePivotOptionsMenus(ByVal PivotTable As PivotTable)
-
-        With PivotTable
-
-            ' Checked only in Pivot display mode; any other mode leaves it unchecked.
-            ribDisplay.Checked = (.DisplayMode = Olap.Data.PivotDisplayMode.Pivot)
-            ribShowHeaders.Checked = .ShowHeaders
-
-        End With
-
-    End Sub
 
     Private Sub InitialisePivotOptionsSubMenus(ByVal PivotTable As PivotTable)
 

@@ -144,20 +144,6 @@ Partial Public Class PivotTableWindow
 
 #Region " Events "
 
-    Private Sub OnRBDistributionExplorer(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
-        If mvarFirstPass Then
-            Exit Sub
-        End If
-
-        ' Turns distribution analysis on only when it is off, before the explorer is attached.
-        If Not PivotTable.DistributionAnalysis Then
-            PivotTable.DistributionAnalysis = True
-        End If
-
-        Me.DistributionExplorer.Attach(PivotTable)
-
-    End Sub
 
     ''' <summary>
     ''' One handler serves the dialog launcher and five buttons. It tells them apart by

@@ -109,20 +109,6 @@ Partial Public Class PivotTableWindow
         Me.RefreshRibbon()
     End Sub
 
-    Friend Sub OnDistributionRun(ByVal MySender As Object, ByVal e As System.EventArgs) Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.OnDistributionRun
-        Dim MyDistribution As IDistributionAnalysis = CType(Me.SelectedDistribution, IDistributionAnalysis)
-        If MyDistribution.Measure Is Nothing Then Return
-        If MyDistribution.Intervals.Count <= 0 Then Return
-
-        Dim MyTable As PivotTable = Me.PivotTable
-        If MyTable Is Nothing Then Return
-
-        ' The analysis runs only while the table has at least one selected measure.
-        If MyTable.SelectedMeasures.Count > 0 Then
-            MyTable.RunOperation(PivotTableOperations.DistributionAnalysis, MyDistribution)
-        End If
-
-    End Sub
 
 
     ''' <summary>

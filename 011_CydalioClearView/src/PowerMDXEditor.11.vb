@@ -8,9 +8,6 @@ Partial Public Class PowerMDXEditor
 	Implements IStatusBar, Win.OLAP.IPivotTableEvents, Common.ISuperToolTip
 	Implements Common.ILicense, Common.IColorSchema, Common.IImageList
 
-    Dim mvarFirstPass As Boolean
-    Dim mvarFindNextRegex As System.Text.RegularExpressions.Regex
-    Dim mvarFindNextStartPos As Integer
 
     Private Function FindText(ByRef MyRegex As System.Text.RegularExpressions.Regex, _
           ByVal MyStartPos As Integer) As Integer

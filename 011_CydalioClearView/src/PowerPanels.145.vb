@@ -12,7 +12,6 @@ Imports data = Cydalio.Win.SQL
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.OLAP.Source
 
-Imports lormetro = Lormetro.Core.net2
 
 Imports com = System.Runtime.InteropServices.ComTypes
 
@@ -161,75 +160,6 @@ Partial Public Class PowerPanels
 
     End Sub
     ''' <summary>
-    ''' Adds toggle, enum and colour buttons for the contour, elevation and surface settings of
-    ''' the first chart group, then loads their help text.
-    ''' </summary>
-    Private Sub CreateChart3dSettingsMenus()
-
-        Dim btn As C1.Win.C1Ribbon.RibbonButton
-        Dim ms As New IO.MemoryStream
-        Dim sw As IO.StreamWriter
-        sw = New IO.StreamWriter(ms)
-
-        Dim img As System.Drawing.Image = Nothing
-        Dim res As Reflection.Assembly = Me.GetType.Assembly
-
-        Dim ticks As Double
-        ticks = Now.Ticks
-
-
-        ' Property paths are plain strings, so the compiler does not catch a renamed chart
-        ' property. All settings in this method target only the first chart group, Group0.
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DContour" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Contour.IsContoured"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Contour.IsContoured"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DZoned" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Contour.IsZoned"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Contour.IsZoned"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DZoneMethod" & ticks, methodology.Graph3DStylesExplorer.EnumProperty("PivotGraph3D", "ChartGroups.Group0.Contour.ZoneMethod", GetType(C1.Win.C1Chart3D.ZoneMethodEnum)))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.EnumProperty("PivotGraph3D", "ChartGroups.Group0.Contour.ZoneMethod", GetType(C1.Win.C1Chart3D.ZoneMethodEnum)), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DDepthCue" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.DepthCue"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.DepthCue"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DDropLines" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.DropLines"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.DropLines"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DMeshed" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.IsMeshed"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.IsMeshed"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DShaded" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.IsShaded"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.IsShaded"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DMeshBottomColor" & ticks, methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.MeshBottomColor"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.MeshBottomColor"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DMeshTopColor" & ticks, methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.MeshTopColor"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.MeshTopColor"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DShadedBottomColor" & ticks, methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.ShadedBottomColor"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.ShadedBottomColor"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DShadedTopColor" & ticks, methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.ShadedTopColor"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ColorProperty("PivotGraph3D", "ChartGroups.Group0.Elevation.ShadedTopColor"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DColumnGrid" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Surface.IsColumnMeshShowing"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Surface.IsColumnMeshShowing"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DRowGrid" & ticks, methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Surface.IsRowMeshShowing"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartGroups.Group0.Surface.IsRowMeshShowing"), btn, sw)
-
-
-        sw.Flush()
-
-        Me.PivotGraph3D.HelpInformation = New Xml.XmlDocument
-        ms.Seek(0, IO.SeekOrigin.Begin)
-        Me.PivotGraph3D.HelpInformation.Load(ms)
-        sw.Close()
-        ms.Close()
-
-    End Sub
-    ''' <summary>
     ''' Adds the chart-area visibility toggle and loads its help text.
     ''' </summary>
     Private Sub CreateChart3dAreaMenus()
@@ -243,76 +173,6 @@ Partial Public Class PowerPanels
         ' call therefore asks to add buttons under the same keys again.
         btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DChartAreaVisible", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.Visible"))
         Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.Visible"), btn, sw)
-
-
-        sw.Flush()
-
-        Me.PivotGraph3D.HelpInformation = New Xml.XmlDocument
-        ms.Seek(0, IO.SeekOrigin.Begin)
-        Me.PivotGraph3D.HelpInformation.Load(ms)
-        sw.Close()
-        ms.Close()
-    End Sub
-    ''' <summary>
-    ''' Adds buttons for the ceiling and floor projections, the view type, boxing and
-    ''' interaction, then loads their help text.
-    ''' </summary>
-    Private Sub CreateChart3dProjectionsMenus()
-
-        Dim btn As C1.Win.C1Ribbon.RibbonButton
-        Dim ms As New IO.MemoryStream
-        Dim sw As IO.StreamWriter
-        sw = New IO.StreamWriter(ms)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DCeilingIsContoured", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Ceiling.IsContoured"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Ceiling.IsContoured"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DCeilingIsZoned", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Ceiling.IsZoned"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Ceiling.IsZoned"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DFloorIsContoured", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Floor.IsContoured"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Floor.IsContoured"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DFloorIsZoned", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Floor.IsZoned"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Floor.IsZoned"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Set3DView", methodology.Graph3DStylesExplorer.EnumProperty("PivotGraph3D", "ChartArea.View.View3D", GetType(C1.Win.C1Chart3D.View3DEnum)))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.EnumProperty("PivotGraph3D", "ChartArea.View.View3D", GetType(C1.Win.C1Chart3D.View3DEnum)), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DBoxed", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Boxed"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.Boxed"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DInteractive", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.IsInteractive"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.View.IsInteractive"), btn, sw)
-
-
-        sw.Flush()
-
-        Me.PivotGraph3D.HelpInformation = New Xml.XmlDocument
-        ms.Seek(0, IO.SeekOrigin.Begin)
-        Me.PivotGraph3D.HelpInformation.Load(ms)
-        sw.Close()
-        ms.Close()
-    End Sub
-    ''' <summary>
-    ''' Adds visibility toggles for the X, Y and Z axes and loads their help text.
-    ''' </summary>
-    Private Sub CreateChart3dAxis()
-
-        Dim btn As C1.Win.C1Ribbon.RibbonButton
-        Dim ms As New IO.MemoryStream
-        Dim sw As IO.StreamWriter
-        sw = New IO.StreamWriter(ms)
-
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DXAxis", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisX.Visible"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisX.Visible"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DYAxis", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisY.Visible"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisY.Visible"), btn, sw)
-
-        btn = Me.PivotGraph3D.RibbonButtons.Add("Toggle3DZAxis", methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisZ.Visible"))
-        Cydalio.Win.Controls.ResourcesHelper.LoadElementInformation(methodology.Graph3DStylesExplorer.ToggleProperty("PivotGraph3D", "ChartArea.AxisZ.Visible"), btn, sw)
 
 
         sw.Flush()

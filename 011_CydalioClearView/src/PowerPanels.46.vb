@@ -45,17 +45,6 @@ Partial Public Class PowerPanels
     Private RTBSurfaceCeilingShowZones As RibbonToggleButton
     Private RTBSurfaceFloorShowContours As RibbonToggleButton
     Private RTBSurfaceFloorShowZones As RibbonToggleButton
-    ''' <summary>
-    ''' The view buttons are read from Chart3D.View3D, not from Chart3DProperties. They all compare
-    ''' the same value, so at most one is pressed.
-    ''' </summary>
-    Private RBGraph3DViewDefault As RibbonToggleButton
-    Private RBGraph3DViewXY_2D_Neg As RibbonToggleButton
-    Private RBGraph3DViewXY_2D_Pos As RibbonToggleButton
-    Private RBGraph3DViewXZ_2D_Neg As RibbonToggleButton
-    Private RBGraph3DViewXZ_2D_Pos As RibbonToggleButton
-    Private RBGraph3DViewYZ_2D_Neg As RibbonToggleButton
-    Private RBGraph3DViewYZ_2D_Pos As RibbonToggleButton
     Private RBGraph3DAxisXVisible As RibbonToggleButton
     Private RBGraph3DAxisYVisible As RibbonToggleButton
     Private RBGraph3DAxisZVisible As RibbonToggleButton
@@ -289,34 +278,5 @@ Partial Public Class PowerPanels
     '
     '
     ' *********************************************************************************************
-    Private Sub CreateChart3dTypeMenus()
-
-        ' This guard makes repeated calls harmless. Without it, each call would add another Bar,
-        ' Scatter and Surface item and attach OnGraph3dType again, so one click would run it
-        ' several times. The fields are only assigned when the split button starts out empty.
-        Dim HasItems As Boolean = C1SplitButtonTypeGraph3D.Items.Count > 0
-
-        If HasItems Then
-            Exit Sub
-        End If
-
-        RBGraph3DTypeBar = New RibbonToggleButton
-        RBGraph3DTypeScatter = New RibbonToggleButton
-        RBGraph3DTypeSurface = New RibbonToggleButton
-
-        RBGraph3DTypeBar.Text = "Bar"
-        RBGraph3DTypeScatter.Text = "Scatter"
-        RBGraph3DTypeSurface.Text = "Surface"
-
-        ' The order of these Add calls sets the menu order: Bar, Scatter, Surface.
-        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeBar)
-        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeScatter)
-        C1SplitButtonTypeGraph3D.Items.Add(RBGraph3DTypeSurface)
-
-        ' One handler serves all three buttons, and the clicked button arrives as sender.
-        AddHandler RBGraph3DTypeBar.Click, AddressOf OnGraph3dType
-        AddHandler RBGraph3DTypeScatter.Click, AddressOf OnGraph3dType
-        AddHandler RBGraph3DTypeSurface.Click, AddressOf OnGraph3dType
-    End Sub
 
 End Class

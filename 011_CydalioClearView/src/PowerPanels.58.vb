@@ -126,7 +126,7 @@ Partial Public Class PowerPanels
 
 	End Sub
 
-	Friend Sub Execute(ByVal MySolutionFile As Cydalio.Solutions.SolutionFile) Implements IExecuteDocuments.Execute
+	Friend Overloads Sub Execute(ByVal MySolutionFile As Cydalio.Solutions.SolutionFile) Implements IExecuteDocuments.Execute
 
 		If MySolutionFile Is Nothing = True Then Exit Sub
 		If MySolutionFile.ReportSheetTypes Is Nothing = True Then Exit Sub
@@ -157,7 +157,7 @@ Partial Public Class PowerPanels
 
 	End Sub
 
-	Friend Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
+	Friend Overloads Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
 
 		IsDocumentChanged = True
 		Dim DockMultiControl As DockMultiReport
@@ -171,7 +171,7 @@ Partial Public Class PowerPanels
 		End If
 	End Sub
 
-	Friend Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, ByVal MyFileName As String, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
+	Friend Overloads Sub Execute(ByVal MyReportSheetTypes As Cydalio.Solutions.ReportSheetTypes, ByVal MyFileName As String, Optional ByVal MyExecute As Boolean = True) Implements IExecuteDocuments.Execute
 		' With MyExecute False the flag is left as it was, and the tab is added and selected but
 		' not focused.
 		If MyExecute = True Then

@@ -598,52 +598,20 @@ Partial Public Class PowerPanels
     Friend WithEvents RTBFooterCompassEast As C1.Win.C1Ribbon.RibbonToggleButton
     Friend WithEvents RTBFooterCompassWest As C1.Win.C1Ribbon.RibbonToggleButton
     Friend WithEvents RBFooterStyle As C1.Win.C1Ribbon.RibbonButton
-    Private RBGraph3DTypeBar As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DTypeScatter As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DTypeSurface As C1.Win.C1Ribbon.RibbonToggleButton
     Private RMContour As C1.Win.C1Ribbon.RibbonMenu
     Private RLGraph3DContourOptions As C1.Win.C1Ribbon.RibbonLabel
     Private RLGraph3DContourMethod As C1.Win.C1Ribbon.RibbonLabel
-    Private RBGraph3DIsContoured As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DIsZoned As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DZoneMethodContours As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DZoneMethodCells As C1.Win.C1Ribbon.RibbonToggleButton
     Private RMElevation As C1.Win.C1Ribbon.RibbonMenu
     Private RLGraph3DElevationOptions As C1.Win.C1Ribbon.RibbonLabel
-    Private RBGraph3DDepthCue As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DDropLines As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DIsMeshed As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DIsShaded As C1.Win.C1Ribbon.RibbonToggleButton
     Private RLGraph3DElevationColors As C1.Win.C1Ribbon.RibbonLabel
-    Private RBGraph3DMeshBottomColor As C1.Win.C1Ribbon.RibbonColorPicker
-    Private RBGraph3DMeshTopColor As C1.Win.C1Ribbon.RibbonColorPicker
-    Private RBGraph3DShadedBottomColor As C1.Win.C1Ribbon.RibbonColorPicker
-    Private RBGraph3DShadedTopColor As C1.Win.C1Ribbon.RibbonColorPicker
     Private RMSurface As C1.Win.C1Ribbon.RibbonMenu
     Private RLGraph3DSurface As C1.Win.C1Ribbon.RibbonLabel
-    Private RBGraph3DSurfaceIsColumnMeshShowing As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DSurfaceIsRowMeshShowing As C1.Win.C1Ribbon.RibbonToggleButton
     Private RMGraph3DCeiling As C1.Win.C1Ribbon.RibbonMenu
     Private RMGraph3DFloor As C1.Win.C1Ribbon.RibbonMenu
     Private RMGraph3DView As C1.Win.C1Ribbon.RibbonMenu
-    Private RCBGraph3DViewBoxed As C1.Win.C1Ribbon.RibbonCheckBox
-    Private RCBGraph3DViewInteractive As C1.Win.C1Ribbon.RibbonCheckBox
-    Private RTBSurfaceCeilingShowContours As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RTBSurfaceCeilingShowZones As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RTBSurfaceFloorShowContours As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RTBSurfaceFloorShowZones As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewXY_2D_Neg As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewXY_2D_Pos As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewXZ_2D_Neg As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewXZ_2D_Pos As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewYZ_2D_Neg As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DViewYZ_2D_Pos As C1.Win.C1Ribbon.RibbonToggleButton
     Private RMGraph3DAxisX As C1.Win.C1Ribbon.RibbonMenu
     Private RMGraph3DAxisY As C1.Win.C1Ribbon.RibbonMenu
     Private RMGraph3DAxisZ As C1.Win.C1Ribbon.RibbonMenu
-    Private RBGraph3DAxisXVisible As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DAxisYVisible As C1.Win.C1Ribbon.RibbonToggleButton
-    Private RBGraph3DAxisZVisible As C1.Win.C1Ribbon.RibbonToggleButton
     Private RBGraph3DAxisXRotated As C1.Win.C1Ribbon.RibbonToggleButton
 
 #Region "LANGUAGE"
@@ -688,15 +656,7 @@ Partial Public Class PowerPanels
     Friend WithEvents RTBPrintFooterItalic As C1.Win.C1Ribbon.RibbonToggleButton
     Friend WithEvents RTBPrintFooterUnderline As C1.Win.C1Ribbon.RibbonToggleButton
     Private RTGReportType As C1.Win.C1Ribbon.RibbonToggleGroup
-    Private MenuPivotDisplaySimple As C1.Win.C1Ribbon.RibbonToggleButton
-    Private MenuPivotDisplayPivot As C1.Win.C1Ribbon.RibbonToggleButton
-    Private MenuPivotDisplayTable As C1.Win.C1Ribbon.RibbonToggleButton
 
-    Private MenuPivotShowHideHeaders As C1.Win.C1Ribbon.RibbonCheckBox
-    Private MenuPivotShowHideRows As C1.Win.C1Ribbon.RibbonCheckBox
-    Private MenuPivotShowHideColumns As C1.Win.C1Ribbon.RibbonCheckBox
-    Private MenuAutoResizeRows As C1.Win.C1Ribbon.RibbonCheckBox
-    Private MenuAutoResizeColumns As C1.Win.C1Ribbon.RibbonCheckBox
     Private RLStaticFunctionsTop As C1.Win.C1Ribbon.RibbonLabel
     Private RLStaticFunctionsBottom As C1.Win.C1Ribbon.RibbonLabel
     Private RLStaticFunctionsLeft As C1.Win.C1Ribbon.RibbonLabel

@@ -10,7 +10,7 @@ Partial Public Class PowerSegmentation
     ''' All three sources share the DimOlapReport type and WithEvents, so any Handles clause follows
     ''' whichever instance is currently assigned.
     ''' </summary>
-    Private WithEvents mvarDimensionsSource, mvarMeasureSource, mvarNamedSetSource As DimOlapReport
+    Private WithEvents mvarDimensionsSource As DimOlapReport
 
 #End Region
 

@@ -281,18 +281,6 @@ Partial Public Class PowerWindow
 #End Region
 
 #Region "Color Schema"
-    ''' <summary>
-    ''' Returns a colorschemaenum value representing the current color schema.
-    ''' </summary>
-    ''' <value></value>
-    ''' <returns></returns>
-    ''' <remarks></remarks>
-    Public ReadOnly Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum Implements IColorSchema.ColorSchema
-        Get
-            ' The scheme comes from MainWindow rather than being held per window.
-            Return MainWindow.ColorSchemaType
-        End Get
-    End Property
 
 #End Region
 

@@ -83,7 +83,7 @@ Partial Public Class PowerWindow
     Private WithEvents RMAxisX As C1.Win.C1Ribbon.RibbonMenu
 
     Private WithEvents RTGAxisX As C1.Win.C1Ribbon.RibbonToggleGroup
-    Private WithEvents RTBAxisXNone, RTBAxisXLeftRight As C1.Win.C1Ribbon.RibbonToggleButton
+    Private WithEvents RTBAxisXNone As C1.Win.C1Ribbon.RibbonToggleButton
 
 #End Region
 

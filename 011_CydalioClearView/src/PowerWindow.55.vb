@@ -5,7 +5,6 @@ Imports Cydalio.Win.OLAP.Source
 Imports Cydalio.Solutions
 Imports Cydalio.Common
 Imports Cydalio.ClearView.PowerPanels
-Imports PowerPanels = Cydalio.ClearView.PowerPanels
 Imports Cydalio.BIAnalysis.RankStability
 
 Partial Public Class PowerWindow

@@ -56,15 +56,6 @@ Partial Public Class PowerWindow
 #End Region
 
 #Region " Ribbon Menu "
-    Private RTGReportType As RibbonToggleGroup
-    Private MenuPivotDisplaySimple As RibbonToggleButton
-    Private MenuPivotDisplayPivot As RibbonToggleButton
-    Private MenuPivotDisplayTable As RibbonToggleButton
-    Private MenuPivotShowHideHeaders As RibbonCheckBox
-    Private MenuPivotShowHideRows As RibbonCheckBox
-    Private MenuPivotShowHideColumns As RibbonCheckBox
-    Private MenuAutoResizeRows As RibbonCheckBox
-    Private MenuAutoResizeColumns As RibbonCheckBox
     Private Sub PreparePivotOptionsMenus()
         ' This runs only once. After the first call the group already holds items, so a later call
         ' cannot create a second set of buttons or attach OnPivotOptions twice, which would run

@@ -8,13 +8,7 @@ Partial Class SQLReportBuilder
     Implements Cydalio.Common.IImageList
     Implements IStatusBar
 
-    Private mvarIsNew As Boolean
-    Private mvarDataSource As Cydalio.Solutions.DataSource
-    Private mvarSQLDBObjectsSource As Cydalio.Win.SQL.SQLDBObjectsSource
-    Private mvarDBDatabase As DBDatabase
-    Private mvarCaller As IPowerPanel
 
-    Private mvarSqlTable As Cydalio.Win.OLAP.SQLTable
 
     Friend Sub New(ByRef MyCaller As IPowerPanel, MyDataSource As Cydalio.Solutions.DataSource)
         MyBase.New()

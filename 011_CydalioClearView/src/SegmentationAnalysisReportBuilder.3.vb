@@ -9,7 +9,6 @@ Imports Cydalio.Win.Controls
 Imports C1.Win.C1Command
 Imports C1.Win.C1Ribbon
 Imports System.EventArgs
-Imports System.EventHandler
 Imports Cydalio.Win.Connection
 
 Partial Public Class SegmentationAnalysisReportBuilder

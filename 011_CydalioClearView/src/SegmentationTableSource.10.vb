@@ -2,7 +2,6 @@ Partial Public Class SegmentationTableSource
     Inherits C1.Win.C1FlexGrid.C1FlexGrid
     Implements Common.IColorSchema
 
-    Public Property SegmentationType As Common.Analysis.SegmentationEnum
 
     Public Property ColorSchema As Common.Constants.ColorSchemaEnum Implements Common.IColorSchema.ColorSchema
         Get

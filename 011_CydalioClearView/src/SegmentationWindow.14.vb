@@ -36,10 +36,6 @@ Partial Class SegmentationWindow
         DirectCast(c, Cydalio.Win.Controls.CPTabBase).ImageList = DirectCast(d, System.Windows.Forms.ImageList)
     End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetTabBaseColorSchema(c As Object, d As Cydalio.Common.Constants.ColorSchemaEnum)
-        DirectCast(c, Cydalio.Win.Controls.CPTabBase).mvarColorSchema = d
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub SetTabPositionTop(c As Object, d As Boolean)

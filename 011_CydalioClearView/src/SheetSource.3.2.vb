@@ -9,7 +9,7 @@ Imports C1.C1Report
 ''' Report sheet whose PanelContainer holds only SmartPanelViewer groups; each group holds
 ''' SmartPanel panels.
 ''' </summary>
-Public Class SheetSource
+Partial Public Class SheetSource
     Inherits CVReportSheet
 
     Protected Overrides Sub OnRaiseCurrentEvent(ByVal MyProperty As Win.OLAP.Source.CVDocumentEvents, ByVal MyData As Object)
@@ -57,23 +57,6 @@ Public Class SheetSource
         End If
     End Sub
 
-    Private Sub InitialiseRibbon()
-        Dim ParentForm As System.Windows.Forms.Form
-        Dim InterfaceType As System.Type
-
-        ParentForm = Me.ParentForm
-
-        If ParentForm IsNot Nothing Then
-            InterfaceType = ParentForm.GetType().GetInterface(GetType(IStatusBar).ToString())
-
-            If InterfaceType IsNot Nothing Then
-                If InterfaceType.IsInterface Then
-                    CType(ParentForm, IStatusBar).UpdateRibbon()
-                End If
-            End If
-        End If
-
-    End Sub
 
     Private Function GetUniquePanelName() As String
         Dim MyName As String

@@ -159,49 +159,6 @@ Partial Public Class SheetSource
         Next
     End Sub
 
-    Protected Overrides Sub OnRaiseCurrentEvent(ByVal MyProperty As Win.OLAP.Source.CVDocumentEvents, ByVal MyData As Object)
-        Dim myForm As Form
-        Dim myInterface As Type
-        Dim myIsTrue As Boolean
-
-        ' The event is recorded before the host window is checked, so mvarCurrentEvent stays
-        ' current even when there is no parent form or status bar.
-        mvarCurrentEvent = MyProperty
-
-        myForm = MyClass.ParentForm
-
-        If myForm Is Nothing Then Exit Sub
-
-        myInterface = myForm.GetType.GetInterface(GetType(IStatusBar).FullName)
-
-        myIsTrue = Not myInterface Is Nothing AndAlso myInterface.IsInterface
-
-        If Not myIsTrue Then Exit Sub
-
-        ' Raw values 0 to 5 sit beside named members. Values 4 and 5, the generate events and
-        ' anything else leave the status bar unchanged.
-        Select Case mvarCurrentEvent
-            Case 0 : CType(myForm, IStatusBar).SetPanelProgress("Connecting...")
-            Case 1 : Call CType(myForm, IStatusBar).Reset()
-            Case 2 : CType(myForm, IStatusBar).SetPanelProgress("Initializing document...")
-            Case 3 : CType(myForm, IStatusBar).SetPanelProgress()
-            Case 4
-            Case 5
-
-            Case CVDocumentEvents.CVDocumentExecuteStarted
-                CType(myForm, IStatusBar).SetPanelProgress("Executing...")
-
-            Case CVDocumentEvents.CVDocumentExecuteCompleted
-                CType(myForm, IStatusBar).SetPanelProgress()
-
-            Case CVDocumentEvents.CVDocumentGenerateStarted
-            Case CVDocumentEvents.CVDocumentGenerateCompleted
-
-            Case Else
-
-        End Select
-
-    End Sub
 
     ''' <summary>
     ''' This does nothing unless the parent form implements IStatusBar. In that case it only resets

@@ -8,7 +8,7 @@ Imports Cydalio.Win.OLAP.Source
 Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 
-Public Class SheetSource
+Partial Public Class SheetSource
     Inherits CVReportSheet
 
 
@@ -264,79 +264,4 @@ Public Class SheetSource
 
     End Sub
 
-    ''' <summary>
-    ''' Adds a chart for the one measure named by the query's UniqueName. It exits without a
-    ''' chart if that measure is not in the table.
-    ''' </summary>
-    Public Overrides Sub AddPivotGraph2d(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraphQuery)
-        Dim sp As SmartPanel
-        Dim g2 As PivotGraph
-        Dim pgs As PivotGraphSetting
-        Dim m As PivotMeasure
-        Dim p As PivotTable
-
-        If mvarOwnerDocument Is Nothing Then
-            Exit Sub
-        End If
-
-        If MyPivotGraphQuery Is Nothing Then
-            Exit Sub
-        End If
-
-        If String.IsNullOrEmpty(MyPivotGraphQuery.PanelID) Then
-            Exit Sub
-        End If
-
-        If String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName) Then
-            Exit Sub
-        End If
-
-        sp = mvarOwnerDocument.GetPanel(MyPivotGraphQuery.PanelID)
-
-        If sp Is Nothing Then
-            Exit Sub
-        End If
-
-        If sp.Controls.Count <= 0 Then
-            Exit Sub
-        End If
-
-        If sp.Controls(0).GetType.BaseType IsNot GetType(PivotTable) Then
-            Exit Sub
-        End If
-
-        p = CType(sp.Controls(0), PivotTable)
-
-        m = p.Measures(MyPivotGraphQuery.UniqueName)
-
-        If m Is Nothing Then
-            Exit Sub
-        End If
-
-        pgs = RT.DefaultPivotGraphSetting
-
-        If pgs Is Nothing Then
-            Exit Sub
-        End If
-
-        pgs = CType(pgs.Clone, PivotGraphSetting)
-
-        If pgs Is Nothing Then
-            pgs = RT.DefaultPivotGraphSetting
-        End If
-
-        g2 = p.AddPivotGraph(pgs, m)
-
-        If g2 Is Nothing Then
-            Exit Sub
-        End If
-
-        g2.ImageList16 = ImageList16
-        g2.Initialize()
-        g2.AttachTo(mvarCurrentPanel)
-        mvarCurrentPanel.Controls.Add(g2)
-        g2.Refresh()
-
-        RefreshPanels()
-    End Sub
 End Class
