@@ -311,9 +311,19 @@ Namespace C1.Win.C1Command
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
         Public Event SelectedPanelChanged As EventHandler
+        Public Event CloseButtonClick As CancelEventHandler
+        Public Event CollapseButtonClick As CancelEventHandler
         Private ReadOnly mButtons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
         Private mSelected As C1NavBarPanel
         Public Sub New()
+            Dim header As New FlowLayoutPanel() With {.Dock = DockStyle.Top, .Height = 24, .FlowDirection = FlowDirection.RightToLeft}
+            Dim closeButton As New Button() With {.Text = "x", .Width = 22, .Height = 20}
+            Dim collapseButton As New Button() With {.Text = "<", .Width = 22, .Height = 20}
+            AddHandler closeButton.Click, Sub(s, e) OnHeaderButton(True)
+            AddHandler collapseButton.Click, Sub(s, e) OnHeaderButton(False)
+            header.Controls.Add(closeButton)
+            header.Controls.Add(collapseButton)
+            Controls.Add(header)
             Controls.Add(mButtons)
         End Sub
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
@@ -339,9 +349,33 @@ Namespace C1.Win.C1Command
                 RaiseEvent SelectedPanelChanged(Me, EventArgs.Empty)
             End Set
         End Property
+        ''' <summary>The header's collapse and close buttons: their events may cancel what they do.</summary>
+        Private Sub OnHeaderButton(close As Boolean)
+            Dim e As New CancelEventArgs()
+            If close Then RaiseEvent CloseButtonClick(Me, e) Else RaiseEvent CollapseButtonClick(Me, e)
+            If e.Cancel Then Return
+            If close Then Visible = False Else Collapsed = Not Collapsed
+        End Sub
         Public Property AllowCollapse As Boolean
         Public Property ButtonFont As Font
+        Private mCollapsed As Boolean
+        Private mExpandedWidth As Integer
+        ''' <summary>A collapsed bar keeps only a narrow strip with its header.</summary>
         Public Property Collapsed As Boolean
+            Get
+                Return mCollapsed
+            End Get
+            Set(value As Boolean)
+                If value = mCollapsed Then Return
+                mCollapsed = value
+                If value Then
+                    mExpandedWidth = Width
+                    Width = 28
+                Else
+                    Width = Math.Max(mExpandedWidth, 28)
+                End If
+            End Set
+        End Property
         Public Property PanelHeaderFont As Font
         Public Property ShowOptionsMenu As Boolean
         Public Property ShowVerticalTextOnCollapse As Boolean

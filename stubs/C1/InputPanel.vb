@@ -337,7 +337,8 @@ Namespace C1.Win.C1InputPanel
     Public Class InputOption
         Inherits InputComponent
         Public Event CheckedChanged As EventHandler
-        Private mSelected As Boolean
+        ''' <summary>Raised when the option becomes the selected entry of its combo box.</summary>
+        Public Event Selected As EventHandler
         Friend OwnerCombo As InputComboBox
         Public Sub New()
             MyBase.New(New Label())
@@ -346,17 +347,11 @@ Namespace C1.Win.C1InputPanel
             Me.New()
             Me.Text = text
         End Sub
-        Public Property Selected As Boolean
-            Get
-                Return OwnerCombo IsNot Nothing AndAlso OwnerCombo.SelectedOption Is Me OrElse OwnerCombo Is Nothing AndAlso mSelected
-            End Get
-            Set(value As Boolean)
-                mSelected = value
-                If OwnerCombo IsNot Nothing AndAlso value Then OwnerCombo.SelectedOption = Me
-            End Set
-        End Property
         Friend Sub OnCheckedChanged()
             RaiseEvent CheckedChanged(Me, EventArgs.Empty)
+        End Sub
+        Friend Sub OnSelected()
+            RaiseEvent Selected(Me, EventArgs.Empty)
         End Sub
         Friend Sub RaiseClick()
             OnClick(EventArgs.Empty)
@@ -397,6 +392,7 @@ Namespace C1.Win.C1InputPanel
             mPrevious?.OnCheckedChanged()
             If now IsNot Nothing Then
                 now.OnCheckedChanged()
+                now.OnSelected()
                 now.RaiseClick()
             End If
             mPrevious = now

@@ -403,7 +403,15 @@ Namespace C1.Win.C1Ribbon
         Protected Sub New(item As ToolStripDropDownItem)
             MyBase.New(item)
             Items = New RibbonItemCollection(Sub() Items.Fill(item.DropDownItems)) With {.Owner = Me}
+            AddHandler item.DropDownItemClicked, Sub(s, e) RaiseEvent DropDownItemClicked(Me, EventArgs.Empty)
         End Sub
+        Public Event DropDownItemClicked As EventHandler
+        ''' <summary>True while the drop-down list is open.</summary>
+        Public ReadOnly Property Popup As Boolean
+            Get
+                Return DirectCast(StripItem, ToolStripDropDownItem).DropDown.Visible
+            End Get
+        End Property
         Public Property WideDropDown As Boolean
         Public ReadOnly Property DropDownItems As RibbonItemCollection
             Get
@@ -480,6 +488,7 @@ Namespace C1.Win.C1Ribbon
     Public Class RibbonComboBox
         Inherits RibbonItem
         Public Event SelectedIndexChanged As EventHandler
+        Public Event ComboItemChanged As EventHandler
         Public Event ChangeCommitted As EventHandler
         Public Event TextChanged As EventHandler
         Public ReadOnly Property Items As RibbonItemCollection
@@ -487,7 +496,10 @@ Namespace C1.Win.C1Ribbon
         Public Sub New()
             MyBase.New(New ToolStripComboBox())
             Items = New RibbonItemCollection(AddressOf FillList) With {.Owner = Me}
-            AddHandler Combo.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, e)
+            AddHandler Combo.SelectedIndexChanged, Sub(s, e)
+                                                       RaiseEvent SelectedIndexChanged(Me, e)
+                                                       RaiseEvent ComboItemChanged(Me, e)
+                                                   End Sub
             AddHandler Combo.ComboBox.SelectionChangeCommitted, Sub(s, e) RaiseEvent ChangeCommitted(Me, e)
             AddHandler Combo.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
         End Sub
