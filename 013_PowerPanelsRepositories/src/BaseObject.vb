@@ -6,14 +6,14 @@ Public MustInherit Class BaseObject
     Implements Cydalio.Common.IBaseObject
 
     Protected mvarObjectGUID As Guid
-    Private mvarRepository As IRepository
+    Private mvarRepository As PowerPanelsRepository
 
-    Protected Sub New(ByVal MyRepository As IRepository, Optional ByVal MyObjectGUID As Object = Nothing)
+    Protected Sub New(ByVal MyRepository As PowerPanelsRepository, Optional ByVal MyObjectGUID As Object = Nothing)
         mvarRepository = MyRepository
         mvarObjectGUID = CommonFunctions.GetGUID(MyObjectGUID)
     End Sub
 
-    Public ReadOnly Property Repository() As IRepository
+    Public ReadOnly Property Repository() As PowerPanelsRepository
         Get
             Return mvarRepository
         End Get

@@ -6,7 +6,7 @@ Public Class OlapServer
     Inherits BaseObject
     Implements IOlapServer
 
-    Friend Sub New(ByVal MyRepository As IRepository)
+    Friend Sub New(ByVal MyRepository As PowerPanelsRepository)
         MyBase.New(MyRepository)
     End Sub
 

@@ -8,7 +8,7 @@ Public NotInheritable Class ServerGroup
     Implements IServerGroup
     Implements ISecurity
 
-    Friend Sub New(ByVal MyRepository As IRepository, ByVal MyGroupGUID As Object)
+    Friend Sub New(ByVal MyRepository As PowerPanelsRepository, ByVal MyGroupGUID As Object)
         MyBase.New(MyRepository, MyGroupGUID)
     End Sub
 

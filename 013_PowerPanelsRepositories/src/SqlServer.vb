@@ -5,7 +5,7 @@ Public Class SqlServer
     Inherits BaseObject
     Implements ISqlServer
 
-    Friend Sub New(ByVal MyRepository As IRepository)
+    Friend Sub New(ByVal MyRepository As PowerPanelsRepository)
         MyBase.New(MyRepository)
     End Sub
 
