@@ -50,7 +50,7 @@ Namespace BIAnalysis.Segmentation
                         ' Node positions are recalculated before invalidating so the repaint of
                         ' the level's bounds uses the new layout.
                         RecalculateNodes()
-                        Me.MainChart.Invalidate(MyLevel.Bounds, True)
+                        Me.SAContainerControl.Invalidate(MyLevel.Bounds, True)
                     End If
                 Case SegmentationLevel.Property.FirstNode
                     If MyValue Is Nothing Then Exit Sub
@@ -66,11 +66,11 @@ Namespace BIAnalysis.Segmentation
                 ' repainting the node's area.
                 Case SegmentationNode.Property.IsSelected, SegmentationNode.Property.Selections, SegmentationNode.Property.Included, SegmentationNode.Property.Level, SegmentationNode.Property.CubeItem, SegmentationNode.Property.ParentNode, SegmentationNode.Property.ChildNodes
                     RecalculateNodes()
-                    Me.MainChart.Invalidate(MyNode.Bounds, True)
+                    Me.SAContainerControl.Invalidate(MyNode.Bounds, True)
                 ' These properties only change appearance, so repainting the node's bounds is
                 ' enough.
                 Case SegmentationNode.Property.Pattern, SegmentationNode.Property.Size, SegmentationNode.Property.Weight, SegmentationNode.Property.Name, SegmentationNode.Property.Description, SegmentationNode.Property.Color, SegmentationNode.Property.Value, SegmentationNode.Property.Font, SegmentationNode.Property.Border
-                    Me.MainChart.Invalidate(MyNode.Bounds, True)
+                    Me.SAContainerControl.Invalidate(MyNode.Bounds, True)
             End Select
         End Sub
 #End Region
@@ -82,7 +82,7 @@ Namespace BIAnalysis.Segmentation
         ''' </summary>
         Public Sub Redraw(ByVal MyNode As SegmentationNode, Optional ByVal MyRecalculate As Boolean = False)
             If MyRecalculate Then RecalculateNodes()
-            Me.MainChart.Invalidate(MyNode.Bounds, True)
+            Me.SAContainerControl.Invalidate(MyNode.Bounds, True)
         End Sub
         Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
             Call MyBase.OnResize(e)
