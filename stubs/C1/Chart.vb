@@ -601,6 +601,7 @@ Namespace C1.Win.C1Chart
         Public Property Thickness As Integer
         Public Property OtherThreshold As Double
         Public Property ThresholdValue As Double
+        Public Property Clockwise As Boolean = True
     End Class
 
     Public Class RadarProperties

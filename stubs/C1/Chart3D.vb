@@ -196,7 +196,23 @@ Namespace C1.Win.C1Chart3D
     End Class
 
     ''' <summary>A line/fill style of the chart's series (color, pattern, thickness).</summary>
+    Public Class Chart3DLineStyle
+        Public Property Color As Color = Color.Black
+        Public Property Pattern As Integer
+        Public Property Thickness As Integer = 1
+    End Class
+
+    Public Class Chart3DSymbolStyle
+        Public Property Color As Color = Color.SteelBlue
+        Public Property OutlineColor As Color = Color.Black
+        Public Property OutlineWidth As Integer = 1
+        Public Property Shape As Integer
+        Public Property Size As Integer = 5
+    End Class
+
     Public Class Chart3DStyle
+        Public ReadOnly Property LineStyle As New Chart3DLineStyle()
+        Public ReadOnly Property SymbolStyle As New Chart3DSymbolStyle()
         Public Property Color As Color = Color.SteelBlue
         Public Property Gradient As Integer
         Public Property HatchStyle As Integer = -1

@@ -637,13 +637,36 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonItem
         Public Event ValueChanged As EventHandler
         Protected ReadOnly Editor As T
+        Private ReadOnly mLabel As Label
         Public Sub New()
-            Me.New(New T())
+            Me.New(New T(), New FlowLayoutPanel() With {.AutoSize = True, .WrapContents = False, .BackColor = Color.Transparent})
         End Sub
-        Private Sub New(c As T)
-            MyBase.New(New ToolStripControlHost(c))
+        Private Sub New(c As T, box As FlowLayoutPanel)
+            MyBase.New(New ToolStripControlHost(box))
             Editor = c
+            mLabel = New Label() With {.AutoSize = True, .Visible = False, .Anchor = AnchorStyles.Left}
+            box.Controls.Add(mLabel)
+            box.Controls.Add(c)
+            AddHandler box.SizeChanged, Sub(s, e) StripItem.Size = box.PreferredSize
         End Sub
+        ''' <summary>The caption shown before the editor.</summary>
+        Public Property Label As String
+            Get
+                Return mLabel.Text
+            End Get
+            Set(value As String)
+                mLabel.Text = value
+                mLabel.Visible = Not String.IsNullOrEmpty(value)
+            End Set
+        End Property
+        Public Property TextAreaWidth As Integer
+            Get
+                Return Editor.Width
+            End Get
+            Set(value As Integer)
+                Editor.Width = value
+            End Set
+        End Property
         Protected Sub OnValueChanged(e As EventArgs)
             RaiseEvent ValueChanged(Me, e)
         End Sub

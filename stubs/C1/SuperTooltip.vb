@@ -20,6 +20,9 @@ Namespace C1.Win.C1SuperTooltip
         End Sub
         Public Property Font As Font
         Public Property BackgroundGradient As BackgroundGradient
+        Public Property Opacity As Double = 1
+        ''' <summary>Images the tool tip texts refer to by key.</summary>
+        Public ReadOnly Property Images As New Dictionary(Of String, Image)
 
         ''' <summary>The plain text of an HTML fragment.</summary>
         Friend Shared Function PlainText(html As String) As String
