@@ -174,11 +174,11 @@ Partial Public MustInherit Class CVReportSheet
     Public Overridable Sub ChangeOrientation()
         ' Only the vertical and horizontal directions are swapped. Any other direction is left as
         ' it is.
-        Select Case Me.Grouper.Direction
+        Select Case Me.MainPanel.PanelDirection
             Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.VerticalPanels
-                Me.Grouper.Direction = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.HorizontalPanels
+                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.HorizontalPanels
             Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.HorizontalPanels
-                Me.Grouper.Direction = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.VerticalPanels
+                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.VerticalPanels
         End Select
     End Sub
 

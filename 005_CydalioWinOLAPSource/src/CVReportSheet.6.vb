@@ -10,12 +10,12 @@ Partial Public MustInherit Class CVReportSheet
             ' When no panel has been chosen, this falls back to the first panel of the first
             ' viewer without storing it. It returns Nothing if there are no viewers or no panels.
             If mvarCurrentPanel Is Nothing Then
-                Dim HasItems As Boolean = Me.ViewerContainer.Viewers IsNot Nothing AndAlso Me.ViewerContainer.Viewers.Count > 0
+                Dim HasItems As Boolean = Me.MainPanel.SmartPanelGroups IsNot Nothing AndAlso Me.MainPanel.SmartPanelGroups.Count > 0
                 If HasItems Then
-                    Dim Viewer As SmartPanelViewer = CType(Me.ViewerContainer.Viewers(0), SmartPanelViewer)
-                    HasItems = Viewer.Panels IsNot Nothing AndAlso Viewer.Panels.Count > 0
+                    Dim Viewer As SmartPanelViewer = CType(Me.MainPanel.SmartPanelGroups(0), SmartPanelViewer)
+                    HasItems = Viewer.SmartPanels IsNot Nothing AndAlso Viewer.SmartPanels.Count > 0
                     If HasItems Then
-                        Return CType(Viewer.Panels(0), SmartPanel)
+                        Return CType(Viewer.SmartPanels(0), SmartPanel)
                     End If
                 End If
             End If
@@ -28,12 +28,12 @@ Partial Public MustInherit Class CVReportSheet
             ' The group is always the parent of the panel: the chosen panel if set, otherwise the
             ' first panel of the first viewer.
             If mvarCurrentPanel Is Nothing Then
-                Dim HasItems As Boolean = Me.ViewerContainer.Viewers IsNot Nothing AndAlso Me.ViewerContainer.Viewers.Count > 0
+                Dim HasItems As Boolean = Me.MainPanel.SmartPanelGroups IsNot Nothing AndAlso Me.MainPanel.SmartPanelGroups.Count > 0
                 If HasItems Then
-                    Dim Viewer As SmartPanelViewer = CType(Me.ViewerContainer.Viewers(0), SmartPanelViewer)
-                    HasItems = Viewer.Panels IsNot Nothing AndAlso Viewer.Panels.Count > 0
+                    Dim Viewer As SmartPanelViewer = CType(Me.MainPanel.SmartPanelGroups(0), SmartPanelViewer)
+                    HasItems = Viewer.SmartPanels IsNot Nothing AndAlso Viewer.SmartPanels.Count > 0
                     If HasItems Then
-                        Return CType(Viewer.Panels(0).Parent, SmartPanelViewer)
+                        Return CType(Viewer.SmartPanels(0).Parent, SmartPanelViewer)
                     End If
                 End If
                 ' No viewers, or a first viewer with no panels, means there is no group.

@@ -219,7 +219,7 @@ Partial Public MustInherit Class CVReportSheet
                             Return
                         End If
 
-                        mVisualSetting = CType(Me.VisualSetting.Item("DEFAULT"), PivotGraphSetting)
+                        mVisualSetting = CType(Me.PivotGraphSettings.Item("DEFAULT"), PivotGraphSetting)
                         ' UpdateSetting runs before the clone so the copy holds the source
                         ' graph's current state. Cloning keeps the new graph from sharing a
                         ' setting object with the source. Without a source setting, the

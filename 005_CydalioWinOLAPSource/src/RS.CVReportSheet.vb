@@ -97,24 +97,24 @@ Partial Public MustInherit Class CVReportSheet
             ' Sizes of zero, below zero or above 100 are not applied and do not reduce the
             ' remainder.
             If iRptGrpType.Size > 0 AndAlso iRptGrpType.Size <= 100 Then
-                vPanel.Size = iRptGrpType.Size
+                vPanel.PanelPercent = iRptGrpType.Size
                 i = i - iRptGrpType.Size
             End If
 
-            Me.MainPanel.Panels.Add(vPanel)
+            Me.MainPanel.SmartPanelGroups.Add(vPanel)
             ' The tag must be set before AddPanels, which exits without adding panels unless
             ' the tag is a ReportGroupType.
             vPanel.Tag = iRptGrpType
 
             Me.AddPanels(vPanel)
 
-            If Not vPanel.Panels Is Nothing AndAlso vPanel.Panels.Count > 1 Then
+            If Not vPanel.SmartPanels Is Nothing AndAlso vPanel.SmartPanels.Count > 1 Then
                 vPanel.ArrangePanels()
             End If
         Next iRptGrpType
 
         ' A single group is neither resized nor arranged here.
-        If Not Me.MainPanel.Panels Is Nothing AndAlso Me.MainPanel.Panels.Count > 1 Then
+        If Not Me.MainPanel.SmartPanelGroups Is Nothing AndAlso Me.MainPanel.SmartPanelGroups.Count > 1 Then
 
             '-------------------------------------
             ' Make the last one take the rest of the space
@@ -122,11 +122,11 @@ Partial Public MustInherit Class CVReportSheet
             If i > 0 AndAlso i < 100 Then
                 ' Every panel added above is a SmartPanelViewer, so this cast holds for them.
                 ' The remainder is added to whatever size the last panel already has.
-                vLastPanel = CType(Me.MainPanel.Panels(Me.MainPanel.Panels.Count - 1), SmartPanelViewer)
-                vLastPanel.Size = vLastPanel.Size + i
+                vLastPanel = CType(Me.MainPanel.SmartPanelGroups(Me.MainPanel.SmartPanelGroups.Count - 1), SmartPanelViewer)
+                vLastPanel.PanelPercent = vLastPanel.PanelPercent + i
             End If
 
-            Me.MainPanel.ArrangePanels()
+            Me.MainPanel.ArrangePanelGroups()
         End If
 
         ' This is reached only when the definition has at least one group, because the early
@@ -195,7 +195,7 @@ Partial Public MustInherit Class CVReportSheet
             iSmartPanel.Controls.Add(iSmartHeader)
 
             If iReportPanelType.Size > 0 AndAlso iReportPanelType.Size <= 100 Then
-                iSmartPanel.Size = iReportPanelType.Size
+                iSmartPanel.PanelPercent = iReportPanelType.Size
                 i = i - iReportPanelType.Size
             End If
 
@@ -208,7 +208,7 @@ Partial Public MustInherit Class CVReportSheet
 
             iSmartPanel.Visible = True
 
-            MyViewer.Panels.Add(iSmartPanel)
+            MyViewer.SmartPanels.Add(iSmartPanel)
 
             '----------------------------------------
             ' Keep the associated report panel
@@ -218,13 +218,13 @@ Partial Public MustInherit Class CVReportSheet
 
         ' Panels within a group follow the same rule as the groups. Arranging them is left to
         ' the caller, which does so only when there is more than one.
-        If Not MyViewer.Panels Is Nothing AndAlso MyViewer.Panels.Count > 1 Then
+        If Not MyViewer.SmartPanels Is Nothing AndAlso MyViewer.SmartPanels.Count > 1 Then
             '-------------------------------------
             ' Make the last one take the rest of the space
             '---------------------------------------
             If i > 0 AndAlso i < 100 Then
-                iLastPanel = CType(MyViewer.Panels(MyViewer.Panels.Count - 1), SmartPanel)
-                iLastPanel.Size = iLastPanel.Size + i
+                iLastPanel = CType(MyViewer.SmartPanels(MyViewer.SmartPanels.Count - 1), SmartPanel)
+                iLastPanel.PanelPercent = iLastPanel.PanelPercent + i
             End If
         End If
     End Sub

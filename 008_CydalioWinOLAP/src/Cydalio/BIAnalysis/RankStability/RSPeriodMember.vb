@@ -54,7 +54,7 @@ Public Class RSTimeMember
     ''' <summary>
     ''' Not part of IRSTimeMember, so code holding only the interface cannot read or set it.
     ''' </summary>
-    Public Property AbsoluteRank() As Integer
+    Public Property AbsoluteRank() As Integer Implements IRSTimeMember.AbsoluteRank
         Get
             Return mvarAbsoluteRank
         End Get
