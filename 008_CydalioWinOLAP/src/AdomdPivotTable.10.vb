@@ -21,7 +21,7 @@ Partial Public Class AdomdPivotTable
         myPivotMeasure.DataBar.Items.Clear()
         myPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.None
 
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case PivotAxisIndex.None, PivotAxisIndex.Default, PivotAxisIndex.Columns
                 For ColIndex = ColStart To Me.Cols.Count - 1
                     ' Only columns whose UserData is Nothing are scanned; any column with

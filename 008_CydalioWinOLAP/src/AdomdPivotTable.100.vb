@@ -48,7 +48,7 @@ Partial Public Class AdomdPivotTable
         ColStart = Me.ColStartIndexForValue
 
         ' Unknown and None take the column behaviour, the same as measures on columns.
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case Cydalio.Olap.Data.PivotAxisIndex.Unknown, Cydalio.Olap.Data.PivotAxisIndex.None, _
                 Cydalio.Olap.Data.PivotAxisIndex.Columns
 

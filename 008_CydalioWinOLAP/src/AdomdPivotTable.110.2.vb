@@ -410,7 +410,7 @@ Partial Public Class AdomdPivotTable
                     ' The note object is created now and travels in the Add item's Tag. If
                     ' none can be created, no Add item is offered, but the menu is still
                     ' shown.
-                    CellNote = CType(Me.CreateCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
+                    CellNote = CType(Me.CreatePivotCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
 
                     If CellNote IsNot Nothing Then
 

@@ -35,7 +35,7 @@ Partial Public Class AdomdPivotTable
         FirstRow = Me.FirstDataRow
         FirstCol = Me.FirstDataCol
 
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case PivotAxisIndex.None, PivotAxisIndex.Slicer, PivotAxisIndex.Columns
                 ' Measures lie along the columns here. Each valid measure with a non-zero
                 ' Value gets its own column at the right, with one count per data row.

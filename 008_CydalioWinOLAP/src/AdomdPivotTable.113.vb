@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
         J = Me.FirstDataRow
         I = Me.FirstDataCol
 
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case PivotAxisIndex.None, PivotAxisIndex.Filter, PivotAxisIndex.Columns
                 If MyMode = PivotShowMode.SparkLines OrElse MyMode = PivotShowMode.SparkLinesRight Then
                     z1 = Me.GetFlexGridStyle(PivotTableStyles.SparkLineRight)

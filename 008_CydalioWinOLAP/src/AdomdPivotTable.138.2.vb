@@ -31,7 +31,7 @@ Partial Public Class AdomdPivotTable
         End If
         Me.PrepareRowPivot()
         Me.PrepareColPivot()
-        Me.DisplayCellExceptions()
+        Me.DisplayExceptions()
         Me.DisplayMemberProperties()
     End Sub
 

@@ -64,16 +64,16 @@ Partial Public Class AdomdPivotTable
                 ' The cell's style name decides which side the sparkline sits on. A style with
                 ' none of these four names leaves the text empty and hides the tooltip.
                 If String.Equals(MyCellStyle.Name, "DataStyle_SparkLinesLeft") Then
-                    TooltipText = Me.GetSparklineTooltipText(SparklinePosition.Left, iRow, iCol)
+                    TooltipText = Me.GetSparklineTooltip(SparklinePosition.Left, iRow, iCol)
                 End If
                 If String.Equals(MyCellStyle.Name, "DataStyle_SparkLinesRight") Then
-                    TooltipText = Me.GetSparklineTooltipText(SparklinePosition.Right, iRow, iCol)
+                    TooltipText = Me.GetSparklineTooltip(SparklinePosition.Right, iRow, iCol)
                 End If
                 If String.Equals(MyCellStyle.Name, "DataStyle_SparkLinesTop") Then
-                    TooltipText = Me.GetSparklineTooltipText(SparklinePosition.Top, iRow, iCol)
+                    TooltipText = Me.GetSparklineTooltip(SparklinePosition.Top, iRow, iCol)
                 End If
                 If String.Equals(MyCellStyle.Name, "DataStyle_SparkLinesBottom") Then
-                    TooltipText = Me.GetSparklineTooltipText(SparklinePosition.Bottom, iRow, iCol)
+                    TooltipText = Me.GetSparklineTooltip(SparklinePosition.Bottom, iRow, iCol)
                 End If
 
                 If IsStrEmptyOrNothing(TooltipText) Then

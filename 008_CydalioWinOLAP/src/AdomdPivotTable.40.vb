@@ -110,7 +110,7 @@ Partial Public Class AdomdPivotTable
 			mvarData = mvarPivotGraphData.Data
 
 			' paiNone is handled the same way as measures on the horizontal axis.
-			Select Case Me.MeasuresAxis
+			Select Case Me.MeasureAxis
 
 				Case PivotAxisIndex.paiNone, PivotAxisIndex.paiHorizontalAxis
 
@@ -381,7 +381,7 @@ Partial Public Class AdomdPivotTable
 			Dim mvarSerie As Integer = 0
 			Dim mvarPoint As Integer = 0
 
-			Select Case Me.MeasuresAxis
+			Select Case Me.MeasureAxis
 
 				Case PivotAxisIndex.paiNone, PivotAxisIndex.paiHorizontalAxis
 

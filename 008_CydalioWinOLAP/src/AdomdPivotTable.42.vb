@@ -70,7 +70,7 @@ Partial Public Class AdomdPivotTable
             MyPivotGraphData.Resize(SeriesCount, PointCount)
             GraphData = MyPivotGraphData.Data
 
-            Select Case Me.MeasuresAxis
+            Select Case Me.MeasureAxis
                 ' A measures axis of None is handled exactly like Columns.
                 Case PivotAxisIndex.None, PivotAxisIndex.Columns
 
@@ -242,7 +242,7 @@ Partial Public Class AdomdPivotTable
             SeriesIndex = 0
             PointIndex = 0
 
-            Select Case Me.MeasuresAxis
+            Select Case Me.MeasureAxis
                 Case PivotAxisIndex.None, PivotAxisIndex.Columns
 
                     ' Every data row is a series, but only the columns of the source measure

@@ -127,7 +127,7 @@ Partial Public Class AdomdPivotTable
                                                 ' Exit Try leaves MyGraphData empty and returns it.
                                                 If graphMeasures.Count <= 0 Then Exit Try
 
-                                                Select Case Me.MeasuresAxis
+                                                Select Case Me.MeasureAxis
 
                                                     Case Cydalio.Olap.Data.PivotAxisIndex.Rows
 

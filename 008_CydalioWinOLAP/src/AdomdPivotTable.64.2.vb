@@ -52,7 +52,7 @@ Partial Public Class AdomdPivotTable
         If localParentHierarchy Is Nothing Then Exit Sub
 
         localCalculatedMember = Nothing
-        localDialog = New DialogPivotCalculatedMember(Me, localParentHierarchy, CType(Me.Images, System.Windows.Forms.ImageList), Me.SuperTooltip, DirectCast(Me, ISuperToolTip))
+        localDialog = New DialogPivotCalculatedMember(Me, localParentHierarchy, CType(Me.Images, System.Windows.Forms.ImageList), Me.C1SuperTooltip, DirectCast(Me, ISuperToolTip))
         ' The dialog is disposed in Finally even if ShowDialog throws. The result is only read
         ' back when IsAccepted, so cancelling leaves localCalculatedMember as Nothing.
         Try

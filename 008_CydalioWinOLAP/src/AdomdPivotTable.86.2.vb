@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
         FirstDataCol = Me.DataStartCol
 
         ' Undefined and None are handled like Columns.
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case PivotAxis.Undefined, PivotAxis.None, PivotAxis.Columns
                 Select Case MyMode
                     Case PivotShowMode.ShowMin, PivotShowMode.ShowMinRight

@@ -27,7 +27,7 @@ Partial Public Class AdomdPivotTable
         Dim Total As Double
         Dim MyValue As Object
 
-        ItemCount = Me.MeasuresCount
+        ItemCount = Me.MeasureCount
         ' With no measures the grid is left unchanged.
         If ItemCount <= 0 Then Exit Sub
         ' FirstRow and FirstCol are read once and never updated. Rank rows or columns inserted

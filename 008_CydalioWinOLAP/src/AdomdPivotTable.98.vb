@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
         ' With measures on columns, each data column belongs to one measure. An average column
         ' then averages one measure across a row, and an average row averages each column
         ' down. With measures on rows the roles swap.
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
 
             ' Unknown and None are laid out the same way as Columns. Plain Average is treated
             ' here as AverageRight.

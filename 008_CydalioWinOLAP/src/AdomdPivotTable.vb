@@ -32,7 +32,7 @@ Partial Public Class AdomdPivotTable
                             colCount = Me.DataColumnCount
                             MySourceMeasure.InitializeStatistics(rowCount, colCount)
                             values = CType(MySourceMeasure.StatisticsValues, Array)
-                            Select Case Me.MeasuresAxis
+                            Select Case Me.MeasureAxis
                                 Case PivotAxisIndex.None, PivotAxisIndex.Columns
                                     For row As Integer = firstRow To Me.Rows.Count - 1
                                         If Me.Rows(row).Node Is Nothing Then
@@ -78,7 +78,7 @@ Partial Public Class AdomdPivotTable
                         Case Else
                             statRow = 0
                             statCol = 0
-                            Select Case Me.MeasuresAxis
+                            Select Case Me.MeasureAxis
                                 Case PivotAxisIndex.None, PivotAxisIndex.Columns
                                     rowCount = Me.DataRowCount
                                     colCount = 0

@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
         ' holding the maximum across each row. Alternatively, one shared Max row holds the maximum
         ' down each column. On the Rows axis the roles swap: one Max row per measure, or one
         ' shared Max column.
-        Select Case Me.MeasuresAxis
+        Select Case Me.MeasureAxis
             Case PivotAxisIndex.Filter, PivotAxisIndex.None, PivotAxisIndex.Columns
                 ' Plain Max is handled as MaxLastColumn here, and as MaxLastRow on the Rows axis.
                 If MyMode = PivotShowMode.Max OrElse MyMode = PivotShowMode.MaxLastColumn Then

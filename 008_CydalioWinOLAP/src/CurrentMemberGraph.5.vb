@@ -46,7 +46,7 @@ Partial Public Class CurrentMemberGraph
         Select Case region
             Case ChartRegionEnum.PlotArea
                 If chg Is Nothing Then
-                    Me.SuperTooltip.Hide(Me)
+                    Me.C1SuperTooltip.Hide(Me)
                     Exit Sub
                 End If
 
@@ -160,12 +160,12 @@ Partial Public Class CurrentMemberGraph
         ' html is still empty here when the cursor is outside the plot area or no point was
         ' within maxDistance.
         If String.IsNullOrEmpty(html) Then
-            Me.SuperTooltip.Hide(Me)
+            Me.C1SuperTooltip.Hide(Me)
             Exit Sub
         End If
 
         loc = Me.PointToClient(Control.MousePosition)
-        Me.SuperTooltip.Show(html, Me, loc)
+        Me.C1SuperTooltip.Show(html, Me, loc)
     End Sub
 
 End Class

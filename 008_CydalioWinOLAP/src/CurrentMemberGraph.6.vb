@@ -46,7 +46,7 @@ Partial Public Class CurrentMemberGraph
         Select Case ChartArea
             Case ChartRegionEnum.PlotArea
                 If ChartGroup1 Is Nothing Then
-                    Me.SuperToolTip.Hide(Me)
+                    Me.C1SuperTooltip.Hide(Me)
                     Return
                 End If
 
@@ -177,12 +177,12 @@ Partial Public Class CurrentMemberGraph
         ' Empty text covers every case with no valid hit, including pointers outside the plot
         ' area.
         If String.IsNullOrEmpty(TooltipText) Then
-            Me.SuperToolTip.Hide(Me)
+            Me.C1SuperTooltip.Hide(Me)
         Else
             ' The tooltip is placed at the current pointer position, converted to this
             ' control's client coordinates.
             point = Me.PointToClient(Control.MousePosition)
-            Me.SuperToolTip.Show(TooltipText, Me, point)
+            Me.C1SuperTooltip.Show(TooltipText, Me, point)
         End If
 
     End Sub

@@ -450,7 +450,7 @@ Partial Public Class CurrentMemberGraph
 
         ' Check if tooltips required
         If Not Me.ShowToolTips Then Exit Sub
-        If Me.SuperToolTip Is Nothing Then Exit Sub
+        If Me.C1SuperTooltip Is Nothing Then Exit Sub
 
         ' Check if owner set
         If mvarOwner Is Nothing Then Exit Sub
