@@ -106,12 +106,6 @@ Partial Public Class AdomdCube
 
     End Function
 
-    Private Function GetCellSet(ByVal MyMDX As String, ByRef MyConnection As AdomdConnection, Optional ByRef MyErrorInfo As ApplicationError = Nothing) As CellSet
-
-        Return Me.GetCellSet(MyMDX, MyConnection, Nothing, MyErrorInfo)
-
-    End Function
-
     Private Function GetCellSet(ByVal MyMDX As String, ByRef MyConnection As AdomdConnection, ByVal MyParameter As AdomdParameter, Optional ByRef MyErrorInfo As ApplicationError = Nothing) As CellSet
 
         Dim MyCellSet As CellSet

@@ -1060,6 +1060,10 @@ Namespace Connectors.Olap
             Return Nothing
         End Function
 
+        Public Overridable Function GetActions(ByVal MyCoordinate As String, ByVal MyCoordinateType As ActionCoordinateTypeEnum, Optional ByVal MyInvocationType As ActionInvocationTypeEnum = 0) As Actions
+            Return Nothing
+        End Function
+
 #End Region
 
 #Region " KPIs "

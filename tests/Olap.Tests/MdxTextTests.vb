@@ -1,0 +1,35 @@
+Imports Cydalio.Common.Constants
+Imports Xunit
+
+''' <summary>
+''' The text rules the pivot's MDX passes through: the query layout ParserBuilder sends, the
+''' clause search the axis parser relies on, and the MDX editor's formatting.
+''' </summary>
+Public Class MdxTextTests
+
+    <Fact>
+    Public Sub OptimizeMdxCommand_TurnsPipesIntoLinesAndDropsBlankLinesAndIndentation()
+        Dim Mdx As String = "WITH|MEMBER [Measures].[x] AS 1||SELECT|" & vbTab & "NON EMPTY {[Measures].[x]} ON 0|  FROM [Sales]|"
+        Assert.Equal("WITH" & vbCrLf & "MEMBER [Measures].[x] AS 1" & vbCrLf & "SELECT" & vbCrLf & "NON EMPTY {[Measures].[x]} ON 0" & vbCrLf & "FROM [Sales]",
+                     CommonRoutines.OptimizeMdxCommand(Mdx))
+    End Sub
+
+    <Fact>
+    Public Sub FindMDXTokenPosition_SkipsTokensInsideBracketsAndBraces()
+        Dim Mdx As String = "SELECT {[Where].[Where]} ON 0 FROM [Sales] WHERE ([Date].[2024])"
+        Assert.Equal(InStr(Mdx, "FROM"), CommonRoutines.FindMDXTokenPosition(Mdx, "FROM"))
+        Assert.Equal(InStrRev(Mdx, "WHERE"), CommonRoutines.FindMDXTokenPosition(Mdx, "WHERE", 1, True))
+        Assert.Equal(0, CommonRoutines.FindMDXTokenPosition("SELECT [a FROM b] ON 0", "FROM"))
+    End Sub
+
+    <Fact>
+    Public Sub FormatMdxSyntax_NamesAxesAndPutsClausesOnTheirOwnLines()
+        Dim Formatted As String = CommonRoutines.FormatMdxSyntax("select {[Measures].[Sales as Amount]} on columns from [Sales]")
+        Dim Lines() As String = Split(Formatted.TrimEnd(), vbCrLf)
+        Assert.Equal("SELECT", Lines(0))
+        Assert.Contains("[Measures].[Sales as Amount]", Formatted)
+        Assert.Contains(Lines, Function(Line) Line.Trim() = "ON AXIS(0)")
+        Assert.Equal("[Sales]", Lines(Lines.Length - 1).Trim())
+    End Sub
+
+End Class
