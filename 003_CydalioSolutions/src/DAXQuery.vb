@@ -80,22 +80,22 @@ End Sub
 ''' <summary>
 ''' Throws if the panel has no parent, since the solution is reached through it.
 ''' </summary>
-Public ReadOnly Property Owner() As Solution Implements Cydalio.Olap.Data.IPivotConnection.Owner
+Public ReadOnly Property Owner() As Solution
   Get
         Return Parent.Solution
   End Get
 End Property
-Public ReadOnly Property Parent() As ReportPanel Implements Cydalio.Olap.Data.IPivotConnection.Parent
+Public ReadOnly Property Parent() As ReportPanel
     Get
         Return mvarParent
     End Get
 End Property
-Public ReadOnly Property Isvalid() As Boolean Implements Cydalio.Olap.Data.IPivotConnection.Isvalid
+Public ReadOnly Property Isvalid() As Boolean
   Get
     Return mvarIsvalid
   End Get
 End Property
-Public ReadOnly Property RootNode() As XmlNode Implements Cydalio.Olap.Data.IPivotConnection.RootNode
+Public ReadOnly Property RootNode() As XmlNode
   'Returns the Root XML Node in the DOM
     Get
         Return mvarRootNode
@@ -119,18 +119,18 @@ Public Property QueryUsageMode() As QueryUsageMode
 End Property
 #End Region
 #Region "XML Node Level Readonly Properties"
-Public ReadOnly Property ConnectionNode() As XmlNode Implements Cydalio.Olap.Data.IDAXCommand.ConnectionNode
+Public ReadOnly Property ConnectionNode() As XmlNode
     Get
         Return XMLHelper.GetXmlNode(RootNode, "DaxConnection")
     End Get
 End Property
 
-Public ReadOnly Property DAXCommandNode() As XmlNode Implements Cydalio.Olap.Data.IDAXCommand.DAXCommandNode
+Public ReadOnly Property DAXCommandNode() As XmlNode
     Get
         Return XMLHelper.GetXmlNode(RootNode, "DaxCommand")
     End Get
 End Property
-Public ReadOnly Property DataSource() As DataSource Implements Cydalio.Olap.Data.IDAXCommand.DataSource
+Public ReadOnly Property DataSource() As DataSource
     Get
 
         Dim mvarDataSource As DataSource = Nothing
@@ -151,7 +151,7 @@ Public ReadOnly Property DataSource() As DataSource Implements Cydalio.Olap.Data
 
     End Get
 End Property
-Public ReadOnly Property PivotStylesNode() As System.Xml.XmlNode Implements Cydalio.Olap.Data.IPivotConnection.PivotStylesNode
+Public ReadOnly Property PivotStylesNode() As System.Xml.XmlNode
     Get
 
         Dim mvarNode As XmlNode = XMLHelper.GetXmlNode(RootNode, GetType(PivotStyles).Name)
@@ -169,7 +169,7 @@ End Property
 ''' Uses the cube of the registered data source first. Otherwise it needs all three of Server,
 ''' Database and Cube, and returns Nothing if any is empty or the lookup finds no cube.
 ''' </summary>
-Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements Cydalio.Olap.Data.IDAXCommand.Cube
+Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements IPivotConnection.Cube
     Get
 
         Dim mvarCubeName As String
@@ -216,7 +216,7 @@ Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements Cydal
 
     End Get
 End Property
-Public Property CubeName() As String Implements Cydalio.Olap.Data.IDAXCommand.CubeName
+Public Property CubeName() As String Implements IPivotConnection.CubeName
     Get
         Return DirectCast(XMLHelper.ParseCDataSection(ConnectionNode, "Cube"), String)
     End Get
@@ -238,7 +238,7 @@ Public Property CubeName() As String Implements Cydalio.Olap.Data.IDAXCommand.Cu
 
     End Set
 End Property
-Public Property DatabaseName() As String Implements Cydalio.Olap.Data.IDAXCommand.DatabaseName
+Public Property DatabaseName() As String Implements IPivotConnection.DatabaseName
     Get
         Return DirectCast(XMLHelper.ParseCDataSection(ConnectionNode, "Database"), String)
     End Get
@@ -304,7 +304,7 @@ Public Property DataSourceName() As String Implements Cydalio.Olap.Data.IPivotCo
     End Set
 
 End Property
-Public Property ServerName() As String Implements Cydalio.Olap.Data.IDAXCommand.ServerName
+Public Property ServerName() As String Implements IPivotConnection.ServerName
   Get
     Return DirectCast(XMLHelper.ParseCDataSection(ConnectionNode, "Server"), String)
   End Get
@@ -322,7 +322,7 @@ Public Property ServerName() As String Implements Cydalio.Olap.Data.IDAXCommand.
 
   End Set
 End Property
-Public Property SolutionName() As String Implements Cydalio.Olap.Data.ISolutionsCommand.SolutionName
+Public Property SolutionName() As String Implements Cydalio.Olap.Data.ISolutionsCommand.SolutionName, IPivotConnection.SolutionName
   Get
     Return DirectCast(XMLHelper.ParseCDataSection(ConnectionNode, "Solution"), String)
   End Get

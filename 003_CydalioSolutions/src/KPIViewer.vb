@@ -68,7 +68,7 @@ Public Class KPIViewer
     '--===============================================================--
     #Region " IPivotConnection Implementation "
     '-------------------------------------------------------------------
-    Public Property QueryUsageMode() As QueryUsageMode Implements Cydalio.Olap.Data.IPivotConnection.QueryUsageMode
+    Public Property QueryUsageMode() As QueryUsageMode
         Get
             Return Me.mvarQueryUsageMode
         End Get
@@ -77,7 +77,7 @@ Public Class KPIViewer
         End Set
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property Owner() As Solution Implements Cydalio.Olap.Data.IPivotConnection.Owner
+    Public ReadOnly Property Owner() As Solution
         Get
             ' Owner and SolutionFile both go through Parent, so they need the ReportPanel
             ' given to the constructor.
@@ -85,31 +85,31 @@ Public Class KPIViewer
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property Parent() As ReportPanel Implements Cydalio.Olap.Data.IPivotConnection.Parent
+    Public ReadOnly Property Parent() As ReportPanel
         Get
             Return Me.mvarParent
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property Isvalid() As Boolean Implements Cydalio.Olap.Data.IPivotConnection.Isvalid
+    Public ReadOnly Property Isvalid() As Boolean
         Get
             Return Me.mvarIsvalid
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property RootNode() As System.Xml.XmlNode Implements Cydalio.Olap.Data.IPivotConnection.RootNode
+    Public ReadOnly Property RootNode() As System.Xml.XmlNode
         Get
             Return Me.mvarRootNode
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property SolutionFile() As SolutionFile Implements Cydalio.Olap.Data.IPivotConnection.SolutionFile
+    Public ReadOnly Property SolutionFile() As SolutionFile
         Get
             Return Me.Parent.SolutionFile
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property ConnectionNode() As System.Xml.XmlNode Implements Cydalio.Olap.Data.IPivotConnection.ConnectionNode
+    Public ReadOnly Property ConnectionNode() As System.Xml.XmlNode
         Get
             ' The node is looked up again on every access, so every getter and setter below
             ' works on the current MdxConnection element of RootNode.
@@ -117,7 +117,7 @@ Public Class KPIViewer
         End Get
     End Property
     '-------------------------------------------------------------------
-    Public ReadOnly Property DataSource() As DataSource Implements Cydalio.Olap.Data.IPivotConnection.DataSource
+    Public ReadOnly Property DataSource() As DataSource
         Get
             Dim mvarDataSource As Solutions.DataSource
             Dim mvarDataSourceID As String

@@ -114,7 +114,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property RootNode() As System.Xml.XmlNode Implements IPivotConnection.RootNode
+    Public ReadOnly Property RootNode() As System.Xml.XmlNode
         Get
             Return Me.mvarRootNode
         End Get
@@ -131,21 +131,21 @@ Public Class PivotQuery
     ''' Unlike the axis and style sections, the MdxConnection and MdxCommand sections are never
     ''' created by this class. These properties return whatever GetXmlNode finds.
     ''' </summary>
-    Public ReadOnly Property ConnectionNode() As System.Xml.XmlNode Implements IPivotConnection.ConnectionNode
+    Public ReadOnly Property ConnectionNode() As System.Xml.XmlNode
         Get
             Return XMLHelper.GetXmlNode(Me.RootNode, "MdxConnection")
         End Get
     End Property
 
 
-    Public ReadOnly Property MdxCommandNode() As System.Xml.XmlNode Implements IPivotConnection.MdxCommandNode
+    Public ReadOnly Property MdxCommandNode() As System.Xml.XmlNode
         Get
             Return XMLHelper.GetXmlNode(Me.RootNode, "MdxCommand")
         End Get
     End Property
 
 
-    Public ReadOnly Property ColumnAxisNode() As System.Xml.XmlNode Implements IPivotConnection.ColumnAxisNode
+    Public ReadOnly Property ColumnAxisNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -169,7 +169,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public ReadOnly Property RowAxisNode() As System.Xml.XmlNode Implements IPivotConnection.RowAxisNode
+    Public ReadOnly Property RowAxisNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -189,7 +189,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public ReadOnly Property FilterAxisNode() As System.Xml.XmlNode Implements IPivotConnection.FilterAxisNode
+    Public ReadOnly Property FilterAxisNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -209,7 +209,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public ReadOnly Property SubcubeAxisNode() As System.Xml.XmlNode Implements IPivotConnection.SubcubeAxisNode
+    Public ReadOnly Property SubcubeAxisNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -230,7 +230,7 @@ Public Class PivotQuery
 
 
 
-    Public ReadOnly Property PivotStylesNode() As System.Xml.XmlNode Implements IPivotConnection.PivotStylesNode
+    Public ReadOnly Property PivotStylesNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -248,7 +248,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotShowModesNode() As System.Xml.XmlNode Implements IPivotConnection.PivotShowModesNode
+    Public ReadOnly Property PivotShowModesNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -263,7 +263,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property SparklinesNode() As System.Xml.XmlNode Implements IPivotConnection.SparklinesNode
+    Public ReadOnly Property SparklinesNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -276,7 +276,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotMeasuresNode() As System.Xml.XmlNode Implements IPivotConnection.PivotMeasuresNode
+    Public ReadOnly Property PivotMeasuresNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -291,7 +291,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotCellNotesNode() As System.Xml.XmlNode Implements IPivotConnection.PivotCellNotesNode
+    Public ReadOnly Property PivotCellNotesNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -306,7 +306,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotParametersNode() As System.Xml.XmlNode Implements IPivotConnection.PivotParametersNode
+    Public ReadOnly Property PivotParametersNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -321,7 +321,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotGraphsNode() As System.Xml.XmlNode Implements IPivotConnection.PivotGraphsNode
+    Public ReadOnly Property PivotGraphsNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -334,7 +334,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotGraphs3DNode() As System.Xml.XmlNode Implements IPivotConnection.PivotGraphs3DNode
+    Public ReadOnly Property PivotGraphs3DNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -347,7 +347,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property StaticDataNode() As System.Xml.XmlNode Implements IPivotConnection.StaticDataNode
+    Public ReadOnly Property StaticDataNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -360,7 +360,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public ReadOnly Property PropertiesNode() As System.Xml.XmlNode Implements IPivotConnection.PropertiesNode
+    Public ReadOnly Property PropertiesNode() As System.Xml.XmlNode
         Get
             Dim objNode As XmlNode
             Dim objNode2 As XmlNode
@@ -440,7 +440,7 @@ Public Class PivotQuery
     ''' lookup is by DataSourceID, not by the display name stored under the "DataSource"
     ''' section.
     ''' </summary>
-    Public ReadOnly Property DataSource() As DataSource Implements IPivotConnection.DataSource
+    Public ReadOnly Property DataSource() As DataSource
         Get
             Dim objResult As DataSource = Nothing
             Dim mvarName As String
@@ -456,7 +456,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements IPivotConnection.Cube, IPivotCommand.Cube
+    Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements IPivotConnection.Cube
         Get
             'Once we resolve the cube we wont want to re-resolve it
             Dim mvarCube As String
@@ -509,7 +509,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property CubeName() As String Implements IPivotConnection.CubeName, IPivotCommand.CubeName
+    Public Property CubeName() As String Implements IPivotConnection.CubeName
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "Cube")
         End Get
@@ -533,7 +533,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property DatabaseName() As String Implements IPivotConnection.DatabaseName, IPivotCommand.DatabaseName
+    Public Property DatabaseName() As String Implements IPivotConnection.DatabaseName
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "Database")
         End Get
@@ -552,7 +552,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property DataSourceID() As String Implements IPivotConnection.DataSourceID, IPivotCommand.DataSourceID
+    Public Property DataSourceID() As String Implements IPivotConnection.DataSourceID
         Get
             ' DataSourceID is the key used by DataSource and Cube to find a registered data
             ' source. InitialiseDocument does not require it.
@@ -569,7 +569,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property DataSourceName() As String Implements IPivotConnection.DataSourceName, IPivotCommand.DataSourceName
+    Public Property DataSourceName() As String Implements IPivotConnection.DataSourceName
         Get
             ' The display name is stored under the "DataSource" section, which is also the
             ' first field InitialiseDocument requires.
@@ -586,7 +586,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property ServerName() As String Implements IPivotConnection.ServerName, IPivotCommand.ServerName
+    Public Property ServerName() As String Implements IPivotConnection.ServerName
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "Server")
         End Get
@@ -601,7 +601,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Property SolutionName() As String Implements IPivotConnection.SolutionName, IPivotCommand.SolutionName
+    Public Property SolutionName() As String Implements IPivotConnection.SolutionName
         Get
             ' SolutionName is stored in the connection section but is neither checked by
             ' InitialiseDocument nor used by Cube.
@@ -725,7 +725,7 @@ Public Class PivotQuery
     ''' falls to the column axis, ColumnAxis included. AxisFunctionsNode and AxisHierarchiesNode
     ''' instead return Nothing for an index they do not list.
     ''' </summary>
-    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode Implements IPivotConnection.AxisMembersNode
+    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode
         Get
             Dim objResult As XmlNode
             Dim objResult2 As XmlNode
@@ -771,7 +771,7 @@ Public Class PivotQuery
     End Property
 
 
-    Public Overridable ReadOnly Property AxisFunctionsNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode Implements IPivotConnection.AxisFunctionsNode
+    Public Overridable ReadOnly Property AxisFunctionsNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode
         Get
             Dim objResult As XmlNode
             Dim objResult2 As XmlNode
@@ -820,7 +820,7 @@ Public Class PivotQuery
         End Get
     End Property
 
-    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode Implements IPivotConnection.AxisHierarchiesNode
+    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As PivotAxisIndex) As System.Xml.XmlNode
         Get
             Dim objResult As XmlNode
             Dim objResult2 As XmlNode

@@ -125,7 +125,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public Property QueryUsageMode() As QueryUsageMode Implements IPivotConnection.QueryUsageMode
+    Public Property QueryUsageMode() As QueryUsageMode
         Get
             Return mvarQueryUsageMode
         End Get
@@ -136,14 +136,14 @@ Public Class RankQuadrantQuery
         End Set
     End Property
 
-    Public ReadOnly Property ConnectionNode() As XmlNode Implements IPivotConnection.ConnectionNode
+    Public ReadOnly Property ConnectionNode() As XmlNode
         Get
             ' Unlike the section getters, a missing MdxConnection is not created here.
             ConnectionNode = Common.XMLHelper.GetXmlNode(Me.RootNode, "MdxConnection")
         End Get
     End Property
 
-    Public ReadOnly Property RowAxisNode() As XmlNode Implements IPivotConnection.RowAxisNode
+    Public ReadOnly Property RowAxisNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -171,7 +171,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property ColumnAxisNode() As XmlNode Implements IPivotConnection.ColumnAxisNode
+    Public ReadOnly Property ColumnAxisNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -194,7 +194,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property FilterAxisNode() As XmlNode Implements IPivotConnection.FilterAxisNode
+    Public ReadOnly Property FilterAxisNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -217,7 +217,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property StyleNode() As XmlNode Implements IPivotConnection.StyleNode
+    Public ReadOnly Property StyleNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -259,7 +259,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotGraphsNode() As XmlNode Implements IPivotConnection.PivotGraphsNode
+    Public ReadOnly Property PivotGraphsNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -279,7 +279,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property SparklinesNode() As XmlNode Implements IPivotConnection.SparklinesNode
+    Public ReadOnly Property SparklinesNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -298,7 +298,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public ReadOnly Property PivotStylesNode() As XmlNode Implements IPivotConnection.PivotStylesNode
+    Public ReadOnly Property PivotStylesNode() As XmlNode
         Get
 
             Dim MyNode As XmlNode
@@ -325,7 +325,7 @@ Public Class RankQuadrantQuery
     ''' Because this is the Default property, query(axis) returns the same node. Any index other
     ''' than RowAxis or FilterAxis, ColumnAxis included, maps to the column axis.
     ''' </summary>
-    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As PivotAxisIndex) As XmlNode Implements IPivotConnection.AxisMembersNode
+    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As PivotAxisIndex) As XmlNode
 
         Get
 
@@ -366,7 +366,7 @@ Public Class RankQuadrantQuery
     ''' Unlike AxisMembersNode, an index other than row, column or filter gives Nothing here
     ''' instead of the column axis.
     ''' </summary>
-    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As PivotAxisIndex) As XmlNode Implements IPivotConnection.AxisHierarchiesNode
+    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As PivotAxisIndex) As XmlNode
 
         Get
 
@@ -495,7 +495,7 @@ Public Class RankQuadrantQuery
         End Get
     End Property
 
-    Public Property CubeName() As String
+    Public Property CubeName() As String Implements IPivotConnection.CubeName
         Get
             CubeName = Common.XMLHelper.ParseCDataSection(Me.ConnectionNode, "Cube")
         End Get
@@ -538,7 +538,7 @@ Public Class RankQuadrantQuery
         End Set
     End Property
 
-    Public Property DataSourceID() As String
+    Public Property DataSourceID() As String Implements IPivotConnection.DataSourceID
         Get
             DataSourceID = Common.XMLHelper.ParseCDataSection(Me.ConnectionNode, "DataSourceID")
         End Get

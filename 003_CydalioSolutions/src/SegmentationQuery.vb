@@ -315,7 +315,7 @@ Public Class SegmentationQuery
     ''' This is the default property, so a query can be indexed by axis directly. Each call may
     ''' create the axis and its AxisMembers section if they are missing.
     ''' </summary>
-    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode Implements Olap.Data.IPivotConnection.AxisMembersNode
+    Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode
         Get
             Select Case MyAxis
                 Case Olap.Data.PivotAxisIndex.ColumnAxisIndex
@@ -369,7 +369,7 @@ Public Class SegmentationQuery
 
     End Property
 
-    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode Implements Olap.Data.IPivotConnection.AxisHierarchiesNode
+    Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode
         Get
             Select Case MyAxis
                 Case Olap.Data.PivotAxisIndex.ColumnAxisIndex
@@ -531,7 +531,7 @@ Public Class SegmentationQuery
         End Set
     End Property
 
-    Public Property DataSourceID() As String
+    Public Property DataSourceID() As String Implements IPivotConnection.DataSourceID
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "DataSourceID")
         End Get
