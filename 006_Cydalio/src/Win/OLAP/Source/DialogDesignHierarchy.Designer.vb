@@ -440,5 +440,7 @@ Partial Class DialogDesignHierarchy
 
     End Sub
 
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents CpHeader1 As Cydalio.Win.Controls.CPHeader
 End Class
 End Namespace

@@ -341,5 +341,8 @@ Partial Class DialogIsolateMembersMore
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents splitterCol As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents splitterFilters As Cydalio.Win.Controls.CPHeader
+    Friend WithEvents splitterRows As Cydalio.Win.Controls.CPHeader
 End Class
 End Namespace

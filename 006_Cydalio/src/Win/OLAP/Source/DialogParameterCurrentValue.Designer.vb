@@ -227,5 +227,7 @@ Partial Class DialogParameterCurrentValue
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
 End Class
 End Namespace

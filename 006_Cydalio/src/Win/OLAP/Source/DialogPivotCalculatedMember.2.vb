@@ -274,6 +274,8 @@ Namespace Win.OLAP.Source
 
 #End Region
 
+        Friend WithEvents DimensionSource1 As CubeObjectsSource
+        Friend WithEvents MeasureSource1 As CubeObjectsSource
     End Class
 
 End Namespace

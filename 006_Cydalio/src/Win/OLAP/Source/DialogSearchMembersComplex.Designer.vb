@@ -655,5 +655,6 @@ Partial Class DialogSearchMembersComplex
 
     End Sub
 
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
 End Class
 End Namespace

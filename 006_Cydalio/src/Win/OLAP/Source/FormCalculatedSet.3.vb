@@ -229,5 +229,8 @@ Partial Public Class FormCalculatedSet
         mvarDragItem = String.Empty
     End Sub
 
+    Friend WithEvents olapDimension As CubeObjectsSource
+    Friend WithEvents olapMeasure As CubeObjectsSource
+    Friend WithEvents olapNamedSet As CubeObjectsSource
 End Class
 End Namespace

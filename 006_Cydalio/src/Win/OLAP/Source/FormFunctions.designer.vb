@@ -366,5 +366,6 @@ Partial Class FormFunctions
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
 End Class
 End Namespace

@@ -203,5 +203,6 @@ Namespace Win.OLAP.Source
 
         End Property
 
+        Friend WithEvents CubeObjectDataTree As CubeObjectsSource
     End Class
 End Namespace
