@@ -35,15 +35,15 @@ Partial Public Class DAXFunctionsClient
     ' Each block starts from a new PivotQueryFunction, so filling the next entry does not touch
     ' one already added.
     With moPivotQueryFunction
-        .ShortFunctionName = "DATE"
-        .FunctionName = "DATE"
+        .Name = "DATE"
+        .DisplayName = "DATE"
         .Description = "Returns the specified date in datetime format."
         ' Syntax marks arguments with « and ». A function with no arguments, such as NOW, still
         ' shows its empty parentheses.
         .Syntax = "DATE(«year»,«month»,«day»)"
         ' ExampleDescription is left empty for every entry here, so the examples carry no separate
         ' caption.
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=DATE(1800,1,2)"
     End With
     ' The entry is added only after all its fields are set, so it is complete once it is in the
@@ -54,11 +54,11 @@ Partial Public Class DAXFunctionsClient
 		'''DATEVALUE 
 		moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
 		With moPivotQueryFunction
-			.ShortFunctionName = "DATEVALUE"
-			.FunctionName = "DATEVALUE"
+			.Name = "DATEVALUE"
+			.DisplayName = "DATEVALUE"
 			.Description = "Converts a date in the form of text to a date in datetime format."
 			.Syntax = "DATEVALUE(date_text)"
-            .ExampleDescription = ""
+            .Comment = ""
             ' The doubled quotes store the text =DATEVALUE("8/1/2009").
             .Example = "=DATEVALUE(""8/1/2009"")"
 		End With
@@ -68,11 +68,11 @@ Partial Public Class DAXFunctionsClient
 		'''DAY 
 		moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
 		With moPivotQueryFunction
-			.ShortFunctionName = "DAY"
-			.FunctionName = "DAY"
+			.Name = "DAY"
+			.DisplayName = "DAY"
 			.Description = "Returns the day of the month, a number from 1 to 31."
             .Syntax = "DAY(«date»)"
-            .ExampleDescription = ""
+            .Comment = ""
             .Example = "=DAY(""3-4-1007"")<br>"
             ' Several examples share one Example string. Each example except the last ends in
             ' <br>, and the next one is appended through moPivotQueryFunctionLastAdded, which is
@@ -90,12 +90,12 @@ Partial Public Class DAXFunctionsClient
 		'''EDATE 
 		moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
 		With moPivotQueryFunction
-			.ShortFunctionName = "EDATE"
-			.FunctionName = "EDATE"
+			.Name = "EDATE"
+			.DisplayName = "EDATE"
 			' A description may contain <br>, the same separator the examples use.
 			.Description = "Returns the date that is the indicated number of months before or after the start date. <br> Use EDATE to calculate maturity dates or due dates that fall on the same day of the month as the date of issue."
             .Syntax = "EDATE(«start_date», «months»)"
-            .ExampleDescription = ""
+            .Comment = ""
             .Example = "=EDATE([TransactionDate],3)"
         End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -104,11 +104,11 @@ Partial Public Class DAXFunctionsClient
 		'''EOMONTH 
 		moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
 		With moPivotQueryFunction
-			.ShortFunctionName = "EOMONTH"
-			.FunctionName = "EOMONTH"
+			.Name = "EOMONTH"
+			.DisplayName = "EOMONTH"
 			.Description = "Returns the date in datetime format of the last day of the month, before or after a specified number of months.<br>Use EOMONTH to calculate maturity dates or due dates that fall on the last day of the month."
             .Syntax = "EOMONTH(«start_date», «months»)"
-            .ExampleDescription = ""
+            .Comment = ""
             .Example = "=EOMONTH(""March 3, 2008"",1.5)"
         End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -117,11 +117,11 @@ Partial Public Class DAXFunctionsClient
     '''HOUR 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "HOUR"
-        .FunctionName = "HOUR"
+        .Name = "HOUR"
+        .DisplayName = "HOUR"
         .Description = "Returns the hour as a number from 0 (12:00 A.M.) to 23 (11:00 P.M.)."
         .Syntax = "HOUR(«datetime»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=HOUR('Orders'[TransactionTime])<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=HOUR(""March 3, 2008 3:00 PM"")"
@@ -133,11 +133,11 @@ Partial Public Class DAXFunctionsClient
     '''MINUTE 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "MINUTE"
-        .FunctionName = "MINUTE"
+        .Name = "MINUTE"
+        .DisplayName = "MINUTE"
         .Description = "Returns the minute as a number from 0 to 59, given a date and time value"
         .Syntax = "MINUTE(«datetime»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=MINUTE('Orders'[TransactionTime])<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=MINUTE(""March 23, 2008 1:45 PM"")"
@@ -148,11 +148,11 @@ Partial Public Class DAXFunctionsClient
     '''MONTH
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "MONTH"
-        .FunctionName = "MONTH"
+        .Name = "MONTH"
+        .DisplayName = "MONTH"
         .Description = "Returns the month as a number from 1 (January) to 12 (December)."
         .Syntax = "MONTH(«datetime»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=MONTH(""March 3, 2008 3:45 PM"")<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=MONTH(Orders[TransactionDate])"
@@ -163,15 +163,15 @@ Partial Public Class DAXFunctionsClient
     '''NOW 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "NOW"
-        .FunctionName = "NOW"
+        .Name = "NOW"
+        .DisplayName = "NOW"
         .Description = "Returns the current date and time in datetime format.<br>"
         ' The description is extended the same way as the examples. The second sentence is
         ' appended after the <br> that ends the first sentence, and Syntax is set only afterwards.
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Description = moPivotQueryFunctionLastAdded.Description & "The NOW function is useful when you need to display the current date and time <br> on a worksheet or calculate a value based on the current date and time,<br>and have that value updated each time you open the worksheet."
         .Syntax = "NOW()"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=NOW()+3.5"
     End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -180,11 +180,11 @@ Partial Public Class DAXFunctionsClient
     '''SECOND 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "SECOND"
-        .FunctionName = "SECOND"
+        .Name = "SECOND"
+        .DisplayName = "SECOND"
         .Description = "Returns the seconds of a time value, as a number from 0 to 59."
         .Syntax = "SECOND(«time»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=SECOND(""March 3, 2008 12:00:03"")<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=SECOND(Orders[TransactionTime])"
@@ -195,11 +195,11 @@ Partial Public Class DAXFunctionsClient
     '''TIME 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "TIME"
-        .FunctionName = "TIME"
+        .Name = "TIME"
+        .DisplayName = "TIME"
         .Description = "Converts hours, minutes, and seconds given as numbers to a time in datetime format."
         .Syntax = "TIME(hour, minute, second)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=TIME(27,0,0)<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=TIME([intHours],[intMinutes],[intSeconds])"
@@ -211,11 +211,11 @@ Partial Public Class DAXFunctionsClient
     '''TIMEVALUE 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "TIMEVALUE"
-        .FunctionName = "TIMEVALUE"
+        .Name = "TIMEVALUE"
+        .DisplayName = "TIMEVALUE"
         .Description = "Converts a time in text format to a time in datetime format."
         .Syntax = "TIMEVALUE(time_text)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "TIMEVALUE(""20:45:30"")"
     End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -224,11 +224,11 @@ Partial Public Class DAXFunctionsClient
     '''TODAY 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "TODAY"
-        .FunctionName = "TODAY"
+        .Name = "TODAY"
+        .DisplayName = "TODAY"
         .Description = "Returns the current date."
         .Syntax = "TODAY()"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=YEAR(TODAY())-1963"
     End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -237,11 +237,11 @@ Partial Public Class DAXFunctionsClient
     '''WEEKDAY 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "WEEKDAY"
-        .FunctionName = "WEEKDAY"
+        .Name = "WEEKDAY"
+        .DisplayName = "WEEKDAY"
         .Description = "Returns a number from 1 to 7 identifying the day of the week of a date.<br>By default the day ranges from 1 (Sunday) to 7 (Saturday)."
         .Syntax = "WEEKDAY(«date», «return_type»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=WEEKDAY([HireDate]+1)"
     End With
     moPivotQueryFunctionGroup.PivotQueryFunctions.Add(moPivotQueryFunction)
@@ -250,11 +250,11 @@ Partial Public Class DAXFunctionsClient
     '''WEEKNUM 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "WEEKNUM"
-        .FunctionName = "WEEKNUM"
+        .Name = "WEEKNUM"
+        .DisplayName = "WEEKNUM"
         .Description = "Returns the week number for the given date and year according to the return_type value.<br>The week number indicates where the week falls numerically within a year."
         .Syntax = "WEEKNUM(«date», «return_type»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=WEEKNUM(""Feb 14, 2010"", 2)<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=WEEKNUM('Employees'[HireDate])"
@@ -265,11 +265,11 @@ Partial Public Class DAXFunctionsClient
     '''YEAR 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "YEAR"
-        .FunctionName = "YEAR"
+        .Name = "YEAR"
+        .DisplayName = "YEAR"
         .Description = "Returns the year of a date as a four digit integer in the range 1900-9999."
         .Syntax = "YEAR(«date»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=YEAR(""March 2007"")<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=YEAR(TODAY())"
@@ -281,11 +281,11 @@ Partial Public Class DAXFunctionsClient
     '''YEARFRAC 
     moPivotQueryFunction = New PivotQueryFunction(moPivotQueryFunctionGroup, FuntionTypeEnum.Server)
     With moPivotQueryFunction
-        .ShortFunctionName = "YEARFRAC"
-        .FunctionName = "YEARFRAC"
+        .Name = "YEARFRAC"
+        .DisplayName = "YEARFRAC"
         .Description = "Calculates the fraction of the year represented by the number of whole days between two dates.<br>Use the YEARFRAC worksheet function to identify the proportion of a whole year's benefits or obligations to assign to a specific term."
         .Syntax = "YEARFRAC(«start_date», «end_date», «basis»)"
-        .ExampleDescription = ""
+        .Comment = ""
         .Example = "=YEARFRAC(Orders[TransactionDate],Orders[ShippingDate])<br>"
         moPivotQueryFunctionLastAdded = moPivotQueryFunction
         moPivotQueryFunctionLastAdded.Example = moPivotQueryFunctionLastAdded.Example & "=YEARFRAC(""Jan 1 2007"",""Mar 1 2007"")"

@@ -31,14 +31,14 @@ Namespace Connectors.Olap
             If mvarPivotQueryFunctionGroups.Count > 0 Then
                 mvarPivotQueryFunctionGroups.Clear()
             End If
-            CreatePQFunctionGroups()
-            SetupCustomFunctions()
-            SetupSearchFunctions()
-            SetupDatePartsFunctions()
-            SetupTimeIntelligenceFunctions()
-            SetupTextFunctions()
-            SetupMathFunctions()
-            SetupLogicalFunctions()
+            ListDateandTimeFunctions()
+            ListFilterFunctions()
+            ListInformationFunctions()
+            ListLogicalFunctions()
+            ListMathandTrigFunctions()
+            ListStatisticalFunctions()
+            ListTextFunctions()
+            ListTimeIntelligenceFunctions()
         End Sub
 
     End Class

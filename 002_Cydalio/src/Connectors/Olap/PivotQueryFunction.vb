@@ -12,6 +12,11 @@ Public Class PivotQueryFunction
     Private mvarComment As String
     Private mvarExample As String
 
+    Public Sub New(ByRef MyQueryFunctionGroup As PivotQueryFunctionGroup, ByVal MyFunctionType As FuntionTypeEnum)
+        mvarQueryFunctionGroup = MyQueryFunctionGroup
+        mvarFunctionType = MyFunctionType
+    End Sub
+
     ''' <summary>
     ''' Returns the function object type.
     ''' </summary>

@@ -125,6 +125,14 @@ Namespace Connectors.Olap
         Dim mvarPivotQueryFunctions As PivotQueryFunctions
         Dim mvarType As FunctionGroupTypeEnum
 
+        Public Sub New(ByRef MyQueryClient As IPivotQueryFunctionClient, ByVal MyName As String, ByVal MyDisplayName As String, ByVal MyDescription As String, ByVal MyType As FunctionGroupTypeEnum)
+            mvarPivotQueryFunctionClient = MyQueryClient
+            Name = MyName
+            DisplayName = MyDisplayName
+            Description = MyDescription
+            mvarType = MyType
+        End Sub
+
         Public Overrides ReadOnly Property Type() As FunctionObjectEnum
             Get
                 Return FunctionObjectEnum.PivotFunctionGroup
