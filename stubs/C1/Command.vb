@@ -219,6 +219,7 @@ Namespace C1.Win.C1Command
     Public Class C1DockingTabPage
         Inherits TabPage
         Public Property CaptionText As String
+        Public Property CaptionVisible As Boolean
         Public Property TabCaption As String
             Get
                 Return Text
@@ -299,6 +300,7 @@ Namespace C1.Win.C1Command
         Public Property AutoDockLeft As Boolean
         Public Property AutoDockRight As Boolean
         Public Property AutoDockTop As Boolean
+        Public Property AllowFloat As Boolean
         Public Property DockingStyle As DockingStyle
     End Class
 
@@ -357,6 +359,12 @@ Namespace C1.Win.C1Command
             If close Then Visible = False Else Collapsed = Not Collapsed
         End Sub
         Public Property AllowCollapse As Boolean
+        Public Property CollapsedBarText As String
+        Public ReadOnly Property SelectedElement As Object
+            Get
+                Return mSelected
+            End Get
+        End Property
         Public Property ButtonFont As Font
         Private mCollapsed As Boolean
         Private mExpandedWidth As Integer
@@ -387,6 +395,8 @@ Namespace C1.Win.C1Command
     Public Class C1NavBarButton
         Public Property Text As String
         Public Property Image As Image
+        Public Property SmallImage As Image
+        Public Property ImageTransparentColor As Color
         Public Property Visible As Boolean = True
     End Class
 

@@ -232,8 +232,19 @@ Namespace C1.Win.C1InputPanel
     Public Class InputLabel
         Inherits InputComponent
         Public Sub New()
-            MyBase.New(New Label() With {.AutoSize = True, .TextAlign = ContentAlignment.MiddleLeft})
+            MyBase.New(New Label() With {.AutoSize = True, .TextAlign = ContentAlignment.MiddleLeft, .ImageAlign = ContentAlignment.MiddleLeft})
         End Sub
+        ''' <summary>An image shown left of the text.</summary>
+        Public Property Image As Image
+            Get
+                Return DirectCast(Control, Label).Image
+            End Get
+            Set(value As Image)
+                Dim l = DirectCast(Control, Label)
+                l.Image = value
+                l.Padding = New Padding(If(value Is Nothing, 0, value.Width + 2), 0, 0, 0)
+            End Set
+        End Property
     End Class
 
     Public Class InputHtmlLabel
@@ -331,6 +342,17 @@ Namespace C1.Win.C1InputPanel
         Public Sub SelectAll()
             Box.SelectAll()
         End Sub
+        ''' <summary>Earlier entries offered as the user types.</summary>
+        Public Property AutoCompleteCustomSource As AutoCompleteStringCollection
+            Get
+                Return Box.AutoCompleteCustomSource
+            End Get
+            Set(value As AutoCompleteStringCollection)
+                Box.AutoCompleteCustomSource = value
+                Box.AutoCompleteSource = AutoCompleteSource.CustomSource
+                Box.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+            End Set
+        End Property
     End Class
 
     ''' <summary>An entry of an input combo box or split button.</summary>
@@ -340,6 +362,7 @@ Namespace C1.Win.C1InputPanel
         ''' <summary>Raised when the option becomes the selected entry of its combo box.</summary>
         Public Event Selected As EventHandler
         Friend OwnerCombo As InputComboBox
+        Public Property ImageIndex As Integer = -1
         Public Sub New()
             MyBase.New(New Label())
         End Sub
@@ -608,6 +631,15 @@ Namespace C1.Win.C1InputPanel
             End Get
             Set(value As Decimal)
                 Box.Increment = value
+            End Set
+        End Property
+        ''' <summary>True while the box shows no value (its text is empty).</summary>
+        Public Property ValueIsNull As Boolean
+            Get
+                Return Box.Text.Trim() = ""
+            End Get
+            Set(value As Boolean)
+                If value Then Box.Text = ""
             End Set
         End Property
         Public Property [ReadOnly] As Boolean

@@ -169,6 +169,8 @@ Namespace C1.Win.C1Ribbon
         Inherits Component
         Friend ReadOnly StripItem As ToolStripItem
         Friend mParent As RibbonItem
+        ''' <summary>Set on the application menu and the quick access bar: the ribbon that shows them above its tabs.</summary>
+        Friend mParentRibbon As C1Ribbon
         Private mToolTip As String = ""
         Private mSmallImage As Image
         Private mLargeImage As Image
@@ -207,6 +209,10 @@ Namespace C1.Win.C1Ribbon
         Public Property Name As String
         Public Property Tag As Object
         Public Property ID As String
+        Public Property CommandName As String
+        Public Property CanBeAddedToQat As Boolean = True
+        Public Property ToolTipTitle As String
+        Public Property ShortcutKeys As Keys
 
         Public Overridable Property Text As String
             Get
@@ -234,6 +240,7 @@ Namespace C1.Win.C1Ribbon
             Set(value As Boolean)
                 mVisible = value
                 If StripItem IsNot Nothing Then StripItem.Visible = value
+                mParentRibbon?.LayoutTopStrip()
             End Set
         End Property
 
@@ -447,7 +454,13 @@ Namespace C1.Win.C1Ribbon
         Public Property Win7Look As Boolean
         Public Property UseOffice2007Style As Boolean
         Public Property ColoredButton As ColoredButton
-        Public Property VisibleInOffice2010 As Boolean = True
+        Public Property VisibleInOffice2010Style As Boolean = True
+        Public Property WordWrap As Boolean
+        Public ReadOnly Property LeftPaneItems As RibbonItemCollection
+            Get
+                Return Items
+            End Get
+        End Property
         Public Property WideRightPane As Boolean
         Public ReadOnly Property RightPaneItems As New RibbonItemCollection(Nothing)
         Public ReadOnly Property BottomPaneItems As New RibbonItemCollection(Nothing)
@@ -556,14 +569,43 @@ Namespace C1.Win.C1Ribbon
                 Combo.Width = value
             End Set
         End Property
+        Public Property DropDownStyle As RibbonComboBoxStyle
+            Get
+                Return ComboBoxStyle
+            End Get
+            Set(value As RibbonComboBoxStyle)
+                ComboBoxStyle = value
+            End Set
+        End Property
+        Public Property MaxDropDownItems As Integer
+            Get
+                Return Combo.MaxDropDownItems
+            End Get
+            Set(value As Integer)
+                Combo.MaxDropDownItems = Math.Max(1, value)
+            End Set
+        End Property
+        ''' <summary>The caption, shown as the combo box's tool tip (a tool strip combo has no label of its own).</summary>
+        Public Property Label As String
+            Get
+                Return ToolTip
+            End Get
+            Set(value As String)
+                ToolTip = value
+            End Set
+        End Property
     End Class
 
     Public Class RibbonFontComboBox
         Inherits RibbonComboBox
+        ''' <summary>The installed font families, listed when the list first opens.</summary>
         Public Sub New()
-            For Each f In FontFamily.Families
-                Items.Add(New RibbonButton(f.Name))
-            Next
+            AddHandler Combo.DropDown, Sub(s, e)
+                                           If Items.Count > 0 Then Return
+                                           For Each f In FontFamily.Families
+                                               Items.Add(New RibbonButton(f.Name))
+                                           Next
+                                       End Sub
         End Sub
     End Class
 
@@ -622,6 +664,14 @@ Namespace C1.Win.C1Ribbon
                 TextBoxWidth = value
             End Set
         End Property
+        Public Property Label As String
+            Get
+                Return ToolTip
+            End Get
+            Set(value As String)
+                ToolTip = value
+            End Set
+        End Property
         Public Property [ReadOnly] As Boolean
             Get
                 Return DirectCast(StripItem, ToolStripTextBox).ReadOnly
@@ -639,7 +689,7 @@ Namespace C1.Win.C1Ribbon
         Protected ReadOnly Editor As T
         Private ReadOnly mLabel As Label
         Public Sub New()
-            Me.New(New T(), New FlowLayoutPanel() With {.AutoSize = True, .WrapContents = False, .BackColor = Color.Transparent})
+            Me.New(New T(), New FlowLayoutPanel() With {.AutoSize = True, .WrapContents = False, .Margin = Padding.Empty})
         End Sub
         Private Sub New(c As T, box As FlowLayoutPanel)
             MyBase.New(New ToolStripControlHost(box))
@@ -788,6 +838,14 @@ Namespace C1.Win.C1Ribbon
                 Editor.Maximum = value
             End Set
         End Property
+        Public Property SmallChange As Integer
+            Get
+                Return Editor.SmallChange
+            End Get
+            Set(value As Integer)
+                Editor.SmallChange = value
+            End Set
+        End Property
     End Class
 
     Public Class RibbonProgressBar
@@ -904,6 +962,16 @@ Namespace C1.Win.C1Ribbon
             End Set
         End Property
         Public Property HasLauncherButton As Boolean
+        Public Property HasLauncher As Boolean
+            Get
+                Return HasLauncherButton
+            End Get
+            Set(value As Boolean)
+                HasLauncherButton = value
+            End Set
+        End Property
+        Public Property LauncherToolTip As String
+        Public Property Image As Image
     End Class
 
     Public Class RibbonGroupCollection
@@ -981,6 +1049,16 @@ Namespace C1.Win.C1Ribbon
                 Return OwnerRibbon
             End Get
         End Property
+        Public Property Font As Font
+            Get
+                Return Page.Font
+            End Get
+            Set(value As Font)
+                Page.Font = value
+            End Set
+        End Property
+        Public Property Appearance As RibbonTabAppearance
+        Public Property ContextualTabGroup As RibbonContextualTabGroup
     End Class
 
     Public Class RibbonTabCollection
@@ -1057,6 +1135,8 @@ Namespace C1.Win.C1Ribbon
         Inherits Control
         Implements ISupportInitialize
         Private ReadOnly mTabControl As New TabControl() With {.Dock = DockStyle.Fill}
+        ''' <summary>Above the tabs: the application menu and the quick access tool bar.</summary>
+        Private ReadOnly mTopStrip As New ToolStrip() With {.Dock = DockStyle.Top, .GripStyle = ToolStripGripStyle.Hidden, .Visible = False}
         Public ReadOnly Property Tabs As RibbonTabCollection
         Public ReadOnly Property ContextualTabGroups As RibbonContextualTabGroupCollection
         Public ReadOnly Property ToolTipSettings As New RibbonToolTipSettings()
@@ -1070,6 +1150,7 @@ Namespace C1.Win.C1Ribbon
             Dock = DockStyle.Top
             Height = 120
             Controls.Add(mTabControl)
+            Controls.Add(mTopStrip)
             AddHandler mTabControl.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedTabChanged(Me, e)
         End Sub
 
@@ -1116,9 +1197,37 @@ Namespace C1.Win.C1Ribbon
             End Set
         End Property
 
+        Private mAppMenu As RibbonApplicationMenu
+        Private mQat As RibbonQat
         Public Property ApplicationMenuHolder As RibbonApplicationMenu
-        Public Property ConfigToolBarHolder As RibbonConfigToolBar
+            Get
+                Return mAppMenu
+            End Get
+            Set(value As RibbonApplicationMenu)
+                mAppMenu = value
+                If value IsNot Nothing Then value.mParentRibbon = Me
+                LayoutTopStrip()
+            End Set
+        End Property
         Public Property QatHolder As RibbonQat
+            Get
+                Return mQat
+            End Get
+            Set(value As RibbonQat)
+                mQat = value
+                If value IsNot Nothing Then value.mParentRibbon = Me
+                LayoutTopStrip()
+            End Set
+        End Property
+        Public Property ConfigToolBarHolder As RibbonConfigToolBar
+
+        Friend Sub LayoutTopStrip()
+            mTopStrip.Items.Clear()
+            For Each it As RibbonItem In {mAppMenu, mQat}
+                If it IsNot Nothing AndAlso it.Visible Then mTopStrip.Items.Add(it.StripItem)
+            Next
+            mTopStrip.Visible = mTopStrip.Items.Count > 0
+        End Sub
         Public Property VisualStyle As VisualStyle
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
