@@ -1,4 +1,5 @@
 Imports Cydalio.Common.Constants
+Imports Cydalio.OlapParser
 Imports Xunit
 
 ''' <summary>
@@ -30,6 +31,16 @@ Public Class MdxTextTests
         Assert.Contains("[Measures].[Sales as Amount]", Formatted)
         Assert.Contains(Lines, Function(Line) Line.Trim() = "ON AXIS(0)")
         Assert.Equal("[Sales]", Lines(Lines.Length - 1).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub FunctionParameterTuple_JoinsTheExpressionWithItsMembersOnce()
+        Dim Parameter As New ParserFunctionParameter With {.Expression = "[Measures].[Sales]", .MembersExpression = "[Date].[2024]|[Store].[Paris]"}
+        Assert.Equal("([Measures].[Sales],[Date].[2024],[Store].[Paris])", Parameter.Clone().TupleExpression)
+        Parameter.MembersExpression = "[Date].[2024]|[Measures].[Sales]"
+        Assert.Equal("([Date].[2024],[Measures].[Sales])", Parameter.TupleExpression)
+        Parameter.MembersExpression = ""
+        Assert.Equal("[Measures].[Sales]", Parameter.TupleExpression)
     End Sub
 
 End Class
