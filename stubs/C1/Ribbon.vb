@@ -264,6 +264,15 @@ Namespace C1.Win.C1Ribbon
             End Set
         End Property
 
+        Public Property Image As Image
+            Get
+                Return SmallImage
+            End Get
+            Set(value As Image)
+                SmallImage = value
+            End Set
+        End Property
+
         Public Property LargeImage As Image
             Get
                 Return mLargeImage
@@ -319,8 +328,10 @@ Namespace C1.Win.C1Ribbon
 
     Public Class RibbonButton
         Inherits RibbonItem
+        Public Event PressedChanged As EventHandler
+        Public Event CheckedChanged As EventHandler
         Public Sub New()
-            MyBase.New(New ToolStripButton())
+            Me.New(New ToolStripButton())
         End Sub
         Public Sub New(text As String)
             Me.New()
@@ -332,37 +343,26 @@ Namespace C1.Win.C1Ribbon
         End Sub
         Protected Sub New(item As ToolStripItem)
             MyBase.New(item)
-        End Sub
-        Public Property Value As Object
-    End Class
-
-    Public Class RibbonToggleButton
-        Inherits RibbonButton
-        Public Event PressedChanged As EventHandler
-        Public Event CheckedChanged As EventHandler
-        Public Sub New()
-            MyBase.New(New ToolStripButton() With {.CheckOnClick = True})
-            AddHandler Button.CheckedChanged, Sub(s, e)
-                                                   RaiseEvent PressedChanged(Me, e)
-                                                   RaiseEvent CheckedChanged(Me, e)
-                                               End Sub
-        End Sub
-        Public Sub New(text As String)
-            Me.New()
-            Me.Text = text
+            If Button IsNot Nothing Then
+                AddHandler Button.CheckedChanged, Sub(s, e)
+                                                       RaiseEvent PressedChanged(Me, e)
+                                                       RaiseEvent CheckedChanged(Me, e)
+                                                   End Sub
+            End If
         End Sub
         Private ReadOnly Property Button As ToolStripButton
             Get
-                Return DirectCast(StripItem, ToolStripButton)
+                Return TryCast(StripItem, ToolStripButton)
             End Get
         End Property
-        Public Property CanDepress As Boolean = True
+        Public Property Value As Object
+        ''' <summary>Shows the button pressed in (a toggle button changes it on each click).</summary>
         Public Property Pressed As Boolean
             Get
-                Return Button.Checked
+                Return Button IsNot Nothing AndAlso Button.Checked
             End Get
             Set(value As Boolean)
-                Button.Checked = value
+                If Button IsNot Nothing Then Button.Checked = value
             End Set
         End Property
         Public Property Checked As Boolean
@@ -373,6 +373,18 @@ Namespace C1.Win.C1Ribbon
                 Pressed = value
             End Set
         End Property
+    End Class
+
+    Public Class RibbonToggleButton
+        Inherits RibbonButton
+        Public Sub New()
+            MyBase.New(New ToolStripButton() With {.CheckOnClick = True})
+        End Sub
+        Public Sub New(text As String)
+            Me.New()
+            Me.Text = text
+        End Sub
+        Public Property CanDepress As Boolean = True
     End Class
 
     Public Class RibbonCheckBox
