@@ -49,6 +49,11 @@ Namespace C1.Win.C1Command
         Rounded
     End Enum
 
+    ''' <summary>A localization entry: the component whose texts it holds.</summary>
+    Public Class Language
+        Public Property Owner As Object
+    End Class
+
     Public Class TabPageEventArgs
         Inherits EventArgs
         Public ReadOnly Property TabPage As C1DockingTabPage
