@@ -201,6 +201,10 @@ Namespace C1.Win.C1Ribbon
             If r IsNot Nothing Then r.OnRibbonEvent(New RibbonEventArgs(RibbonEventType.Click, Me))
         End Sub
 
+        Public Overrides Function ToString() As String
+            Return Text
+        End Function
+
         ''' <summary>Raises Click as if the user had clicked the item.</summary>
         Public Sub PerformClick()
             OnClick(EventArgs.Empty)
@@ -498,8 +502,16 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonItemContainer
     End Class
 
+    ''' <summary>Toggle buttons of which one at a time is pressed.</summary>
     Public Class RibbonToggleGroup
         Inherits RibbonItemContainer
+        Public Sub New()
+            AddHandler Strip.ItemClicked, Sub(s, e)
+                                              For Each b In Items.OfType(Of RibbonButton)()
+                                                  b.Pressed = b.StripItem Is e.ClickedItem
+                                              Next
+                                          End Sub
+        End Sub
     End Class
 
     Public Class RibbonQat
