@@ -31,11 +31,11 @@ Namespace Connectors.Olap
 
             '================ Is ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "Is"
-            item.Caption = "Is"
-            item.descriptionFull = "Returns TRUE if two compared objects are equivalent, FALSE otherwise."
+            item.Name = "Is"
+            item.DisplayName = "Is"
+            item.Description = "Returns TRUE if two compared objects are equivalent, FALSE otherwise."
             item.Syntax = "«Object 1» Is «Object 2»"
-            item.Description = "The Is function is typically used for tuples and members to determine whether the objects are idempotent."
+            item.Comment = "The Is function is typically used for tuples and members to determine whether the objects are idempotent."
             ' Examples are HTML, and <BR> puts the lead-in sentence and the query expression on
             ' separate lines.
             item.example = "The following example returns FALSE:<BR>"
@@ -43,40 +43,40 @@ Namespace Connectors.Olap
             relatedItem.example &= "Time.[1996] Is NULL"
             ' Entries are added in the order they are built here: Is, IsAncestor, IsEmpty,
             ' IsGeneration, IsLeaf, IsSibling.
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             '================ IsAncestor ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "IsAncestor"
-            item.Caption = "IsAncestor"
-            item.descriptionFull = "Returns TRUE if a specified member is an ancestor of another specified member, FALSE otherwise."
+            item.Name = "IsAncestor"
+            item.DisplayName = "IsAncestor"
+            item.Description = "Returns TRUE if a specified member is an ancestor of another specified member, FALSE otherwise."
             item.Syntax = "IsAncestor(«Member1»,«Member2»)"
-            item.Description = "This function returns TRUE if the member indicated in «Member1» is an ancestor of the member specified in «Member2»."
+            item.Comment = "This function returns TRUE if the member indicated in «Member1» is an ancestor of the member specified in «Member2»."
             item.example = "The following example returns TRUE if [Time].CurrentMember is an ancestor of [Time].[January]:<BR>"
             relatedItem = item
             relatedItem.example &= "IsAncestor([Time].CurrentMember, [Time].[January])"
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             '================ Is Empty ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "IsEmpty"
-            item.Caption = "IsEmpty"
-            item.descriptionFull = "Determines if an expression evaluates to the empty cell value."
-            item.Syntax = "IsEmpty(«Value Expression»)"
+            item.Name = "IsEmpty"
+            item.DisplayName = "IsEmpty"
             item.Description = "Determines if an expression evaluates to the empty cell value."
+            item.Syntax = "IsEmpty(«Value Expression»)"
+            item.Comment = "Determines if an expression evaluates to the empty cell value."
             ' This example is a single sentence with no <BR> and no separate expression line.
             item.example = "IsEmpty(Measures.CurrentMember) returns TRUE if Measures.CurrentMember is an empty cell."
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             '================ IsGeneration ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "IsGeneration"
-            item.Caption = "IsGeneration"
-            item.descriptionFull = "Returns TRUE if a specified member is in a specified generation, FALSE otherwise."
+            item.Name = "IsGeneration"
+            item.DisplayName = "IsGeneration"
+            item.Description = "Returns TRUE if a specified member is in a specified generation, FALSE otherwise."
             item.Syntax = "IsGeneration(«Member»,«Numeric Expression»)"
             ' The trailing space matters because the next sentences are appended with no separator
             ' and would otherwise run together.
-            item.Description = "This function returns TRUE if the member indicated in «Member» is in the generation specified in «Numeric Expression». "
+            item.Comment = "This function returns TRUE if the member indicated in «Member» is in the generation specified in «Numeric Expression». "
             relatedItem = item
             ' These appends build one paragraph in reading order, so the leaf rule must come
             ' before the "+ 1" rule that depends on it.
@@ -88,31 +88,31 @@ Namespace Connectors.Olap
             item.example = "The following example returns TRUE if [Time].CurrentMember is part of the second generation:<BR>"
             relatedItem = item
             relatedItem.example &= "IsGeneration([Time].CurrentMember, 2)"
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             '================ IsIsLeaf ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "IsIsLeaf"
-            item.Caption = "IsLeaf"
-            item.descriptionFull = "Returns TRUE if a specified member is a leaf member, FALSE otherwise."
+            item.Name = "IsIsLeaf"
+            item.DisplayName = "IsLeaf"
+            item.Description = "Returns TRUE if a specified member is a leaf member, FALSE otherwise."
             item.Syntax = "IsLeaf(«Member»)"
-            item.Description = "This function returns TRUE if the member indicated in «Member» is a leaf member."
+            item.Comment = "This function returns TRUE if the member indicated in «Member» is a leaf member."
             item.example = "The following example returns TRUE if [Time].CurrentMember is a leaf member:<BR>"
             relatedItem = item
             relatedItem.example &= "IsLeaf([Time].CurrentMember)"
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             '================ IsSibling ================
             item = New PivotQueryFunction(mainItem, FuntionTypeEnum.Server)
-            item.funcName = "IsSibling"
-            item.Caption = "IsSibling"
-            item.descriptionFull = "Returns TRUE if a specified member is a sibling of another specified member, FALSE otherwise."
+            item.Name = "IsSibling"
+            item.DisplayName = "IsSibling"
+            item.Description = "Returns TRUE if a specified member is a sibling of another specified member, FALSE otherwise."
             item.Syntax = "IsSibling(«Member1»,«Member2»)"
-            item.Description = "This function returns TRUE if the member indicated in «Member 1» is a sibling of the member specified in «Member 2»."
+            item.Comment = "This function returns TRUE if the member indicated in «Member 1» is a sibling of the member specified in «Member 2»."
             item.example = "The following example returns TRUE if [Time].[1995] is a sibling of [Time].[1997]:<BR>"
             relatedItem = item
             relatedItem.example &= "IsSibling([Time].[1995], [Time].[1997])"
-            mainItem.Items.Add(item)
+            mainItem.PivotQueryFunctions.Add(item)
 
             ' The group is registered only after all six entries have been added.
             mvarPivotQueryFunctionGroups.Add(mainItem)

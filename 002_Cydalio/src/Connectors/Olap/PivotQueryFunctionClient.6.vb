@@ -25,55 +25,55 @@ Partial Public Class PivotQueryFunctionClient
         'CalculationPassValue (String Expression, Pass Value [, Access Flag ])
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "CalculationPassValue"
-        lvarPivotQueryFunction.Caption = "CalculationPassValue"
+        lvarPivotQueryFunction.DisplayName = "CalculationPassValue"
         lvarPivotQueryFunction.Description = "Returns the value of a Multidimensional Expressions (MDX) expression evaluated over the specified calculation pass of a cube."
         ' Syntax notation used throughout: «» marks a placeholder, square brackets mark an
         ' optional argument, and "..." marks an argument that may repeat.
         lvarPivotQueryFunction.Syntax = "CalculationPassValue(«String Expression», «Pass Value»[, «Access Flag»])"
         ' ReturnType and Parameters are left as empty strings on every entry in both groups. The
         ' argument list appears only inside Syntax.
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'CoalesceEmpty (String Expression [, String Expression ]...)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "CoalesceEmpty"
-        lvarPivotQueryFunction.Caption = "CoalesceEmpty"
+        lvarPivotQueryFunction.DisplayName = "CoalesceEmpty"
         lvarPivotQueryFunction.Description = "Coalesces an empty cell value to a number or string and returns the coalesced value."
         lvarPivotQueryFunction.Syntax = "CoalesceEmpty(«String Expression»[, «String Expression»]...)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'IIf (Logical Expression, String Expression1, String Expression2)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "IIf"
-        lvarPivotQueryFunction.Caption = "IIf"
+        lvarPivotQueryFunction.DisplayName = "IIf"
         lvarPivotQueryFunction.Description = "Returns one of two numeric or string values determined by a logical test."
         lvarPivotQueryFunction.Syntax = "IIf(«Logical Expression», «String Expression1», «String Expression2»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'LookupCube (cube String, String Expression)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "LookupCube"
-        lvarPivotQueryFunction.Caption = "LookupCube"
+        lvarPivotQueryFunction.DisplayName = "LookupCube"
         lvarPivotQueryFunction.Description = "Returns the value of a Multidimensional Expressions (MDX) expression evaluated over another specified cube in the same database."
         lvarPivotQueryFunction.Syntax = "LookupCube(«Cube String», «String Expression»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'MemberToStr
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "MemberToStr"
-        lvarPivotQueryFunction.Caption = "MemberToStr"
+        lvarPivotQueryFunction.DisplayName = "MemberToStr"
         lvarPivotQueryFunction.Description = "Returns a string in Multidimensional Expressions (MDX) format from a member."
         lvarPivotQueryFunction.Syntax = "MemberToStr(«Member»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Name - Dimension
@@ -82,124 +82,124 @@ Partial Public Class PivotQueryFunctionClient
         ' suffix in Name and Caption so that they can be told apart in the list. Their Syntax
         ' shows the plain MDX form.
         lvarPivotQueryFunction.Name = "Name - Dimension"
-        lvarPivotQueryFunction.Caption = "Name - Dimension"
+        lvarPivotQueryFunction.DisplayName = "Name - Dimension"
         lvarPivotQueryFunction.Description = "Returns the name of a dimension."
         ' Property forms have no parentheses. The placeholder before the dot is the object the
         ' property is read from.
         lvarPivotQueryFunction.Syntax = "«Dimension».Name"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Name - Level
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Name - Level"
-        lvarPivotQueryFunction.Caption = "Name - Level"
+        lvarPivotQueryFunction.DisplayName = "Name - Level"
         lvarPivotQueryFunction.Description = "Returns the name of a level."
         lvarPivotQueryFunction.Syntax = "«Level».Name"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Name - Member
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Name - Member"
-        lvarPivotQueryFunction.Caption = "Name - Member"
+        lvarPivotQueryFunction.DisplayName = "Name - Member"
         lvarPivotQueryFunction.Description = "Returns the name of a member."
         lvarPivotQueryFunction.Syntax = "«Member».Name"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Name - Hierarchy
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Name - Hierarchy"
-        lvarPivotQueryFunction.Caption = "Name - Hierarchy"
+        lvarPivotQueryFunction.DisplayName = "Name - Hierarchy"
         lvarPivotQueryFunction.Description = "Returns the name of a hierarchy."
         lvarPivotQueryFunction.Syntax = "«Hierarchy».Name"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'PropertyValue (property_name)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Properties"
-        lvarPivotQueryFunction.Caption = "Properties"
+        lvarPivotQueryFunction.DisplayName = "Properties"
         lvarPivotQueryFunction.Description = "Returns a string containing a member property value."
         lvarPivotQueryFunction.Syntax = "«Member».Properties(«String Expression»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'User Name
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "UserName"
-        lvarPivotQueryFunction.Caption = "UserName"
+        lvarPivotQueryFunction.DisplayName = "UserName"
         lvarPivotQueryFunction.Description = "Returns the domain name and user name of the current connection."
         ' UserName takes no arguments and no parentheses, so its Syntax is just the bare name.
         lvarPivotQueryFunction.Syntax = "UserName"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'SetToStr (Set)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "SetToStr"
-        lvarPivotQueryFunction.Caption = "SetToStr"
+        lvarPivotQueryFunction.DisplayName = "SetToStr"
         lvarPivotQueryFunction.Description = "Constructs a string in Multidimensional Expressions (MDX) format from a set."
         lvarPivotQueryFunction.Syntax = "SetToStr(«Set»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'TupleToStr (Tuple)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "TupleToStr"
-        lvarPivotQueryFunction.Caption = "TupleToStr"
+        lvarPivotQueryFunction.DisplayName = "TupleToStr"
         lvarPivotQueryFunction.Description = "Returns a string in Multidimensional Expressions (MDX) format from a specified tuple."
         lvarPivotQueryFunction.Syntax = "TupleToStr(«Tuple»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'UniqueName - Dimension
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "UniqueName - Dimension"
-        lvarPivotQueryFunction.Caption = "UniqueName - Dimension"
+        lvarPivotQueryFunction.DisplayName = "UniqueName - Dimension"
         lvarPivotQueryFunction.Description = "Returns the unique name of a specified dimension."
         lvarPivotQueryFunction.Syntax = "«Dimension».UniqueName"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'UniqueName - Level
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "UniqueName - Level"
-        lvarPivotQueryFunction.Caption = "UniqueName - Level"
+        lvarPivotQueryFunction.DisplayName = "UniqueName - Level"
         lvarPivotQueryFunction.Description = "Returns the unique name of a specified level."
         lvarPivotQueryFunction.Syntax = "«Level».UniqueName"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'UniqueName - Member
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "UniqueName"
-        lvarPivotQueryFunction.Caption = "UniqueName"
+        lvarPivotQueryFunction.DisplayName = "UniqueName"
         lvarPivotQueryFunction.Description = "Returns the unique name of a specified member."
         lvarPivotQueryFunction.Syntax = "«Member».UniqueName"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'UniqueName - Hierarchy
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "UniqueName"
-        lvarPivotQueryFunction.Caption = "UniqueName"
+        lvarPivotQueryFunction.DisplayName = "UniqueName"
         lvarPivotQueryFunction.Description = "Returns the unique name of a specified hierarchy."
         lvarPivotQueryFunction.Syntax = "«Hierarchy».UniqueName"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         ' The group is appended only after all its entries have been added, so anything reading
@@ -224,44 +224,44 @@ Partial Public Class PivotQueryFunctionClient
         'Current member of a set
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Current"
-        lvarPivotQueryFunction.Caption = "Current"
+        lvarPivotQueryFunction.DisplayName = "Current"
         lvarPivotQueryFunction.Description = "Returns the current tuple from a set during an iteration."
         lvarPivotQueryFunction.Syntax = "«Set».Current"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Item - Member
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Item - Member"
-        lvarPivotQueryFunction.Caption = "Item - Member"
+        lvarPivotQueryFunction.DisplayName = "Item - Member"
         lvarPivotQueryFunction.Description = "Returns a member from the tuple specified in Tuple."
         ' Here Index selects a member by its position within the tuple.
         lvarPivotQueryFunction.Syntax = "«Tuple».Item(«Index»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'Item - Tuple
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "Item - Tuple"
-        lvarPivotQueryFunction.Caption = "Item - Tuple"
+        lvarPivotQueryFunction.DisplayName = "Item - Tuple"
         lvarPivotQueryFunction.Description = "Returns a tuple from the set specified in Set."
         ' The vertical bar separates two alternative argument forms: one or more string
         ' expressions, or a single index.
         lvarPivotQueryFunction.Syntax = "«Set».Item(«String Expression»[, «String Expression»...] | «Index»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         'StrToTuple (String Expression)
         lvarPivotQueryFunction = New PivotQueryFunction(lvarPivotQueryFunctionGroup, FuntionTypeEnum.Server)
         lvarPivotQueryFunction.Name = "StrToTuple"
-        lvarPivotQueryFunction.Caption = "StrToTuple"
+        lvarPivotQueryFunction.DisplayName = "StrToTuple"
         lvarPivotQueryFunction.Description = "Constructs a tuple from a specified string expression in Multidimensional Expressions (MDX) format."
         lvarPivotQueryFunction.Syntax = "StrToTuple(«String Expression»)"
-        lvarPivotQueryFunction.ReturnType = ""
-        lvarPivotQueryFunction.Parameters = ""
+        lvarPivotQueryFunction.Comment = ""
+        lvarPivotQueryFunction.Comment = ""
         lvarPivotQueryFunctionGroup.PivotQueryFunctions.Add(lvarPivotQueryFunction)
 
         mvarPivotQueryFunctionGroups.Add(lvarPivotQueryFunctionGroup)

@@ -29,6 +29,7 @@ Namespace Connectors.Olap
             Me.ListOlapArrayFunctions()
             Me.ListOlapDimensionFunctions()
             Me.ListOlapHierarchyFunctions()
+            Me.ListKPIFunctions()
             Me.ListOlapLevelFunctions()
             Me.ListOlapLogicalFunctions()
             Me.ListOlapMemberFunctions()
@@ -51,6 +52,30 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        ''' <summary>
+        ''' Builds the "Type Conversion Functions" server group: the functions that turn a string
+        ''' into a member, set, tuple or value and back.
+        ''' </summary>
+        Private Sub ListOlapTypeConversionFunctions()
+            Dim aFunctionGroup As New PivotQueryFunctionGroup(Me, "Type Conversion Functions", "Type Conversion Functions", "Type Conversion Functions", FunctionGroupTypeEnum.Server)
+            For Each aEntry As String() In New String()() {
+                    New String() {"MemberToStr", "Returns the unique name of a member.", "MemberToStr(«Member»)"},
+                    New String() {"SetToStr", "Returns the text of a set.", "SetToStr(«Set»)"},
+                    New String() {"StrToMember", "Returns the member that a unique name in a string specifies.", "StrToMember(«String Expression»)"},
+                    New String() {"StrToSet", "Returns the set that a string expression specifies.", "StrToSet(«String Expression»)"},
+                    New String() {"StrToTuple", "Returns the tuple that a string expression specifies.", "StrToTuple(«String Expression»)"},
+                    New String() {"StrToValue", "Returns the value that a string expression specifies.", "StrToValue(«String Expression»)"},
+                    New String() {"TupleToStr", "Returns the text of a tuple.", "TupleToStr(«Tuple»)"}}
+                Dim aFunction As New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
+                aFunction.Name = aEntry(0)
+                aFunction.DisplayName = aEntry(0)
+                aFunction.Description = aEntry(1)
+                aFunction.Syntax = aEntry(2)
+                aFunctionGroup.PivotQueryFunctions.Add(aFunction)
+            Next
+            mvarPivotQueryFunctionGroups.Add(aFunctionGroup)
+        End Sub
+
         Private Sub ListOlapArrayFunctions()
             Dim aFunction As PivotQueryFunction
             Dim aFunctionGroup As PivotQueryFunctionGroup
@@ -61,11 +86,11 @@ Namespace Connectors.Olap
             ' Every entry names its group when created and is still added to that group's list
             ' explicitly below.
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
-            aFunction.Keyword = "SetToArray"
+            aFunction.DisplayName = "SetToArray"
             aFunction.Name = "SetToArray"
             aFunction.Description = "Converts one or more sets to an array for use in a user-defined function."
             aFunction.Syntax = "SetToArray(«Set»[, «Set»]...[, «Numeric Expression»])"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "SetToArray(Geography.Members, Measures.Sale)"
             ' A group is added to the catalogue only after all of its entries are attached.
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
@@ -82,49 +107,49 @@ Namespace Connectors.Olap
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
             ' Several entries in this group share the keyword Dimension. Only Name tells them
             ' apart, so Name should stay unique within a group.
-            aFunction.Keyword = "Dimension"
+            aFunction.DisplayName = "Dimension"
             aFunction.Name = "Dimension - Hierarchy"
             aFunction.Description = "Returns the dimension that contains a specified hierarchy."
             aFunction.Syntax = "«Hierarchy».Dimension"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "FiscalYear.Dimension returns FiscalYear"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
-            aFunction.Keyword = "Dimension"
+            aFunction.DisplayName = "Dimension"
             aFunction.Name = "Dimension - Level"
             aFunction.Description = "Returns the dimension that contains a specified level."
             aFunction.Syntax = "«Level».Dimension"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "Year.Dimension returns Time"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
-            aFunction.Keyword = "Dimension"
+            aFunction.DisplayName = "Dimension"
             aFunction.Name = "Dimension - Member"
             aFunction.Description = "Returns the dimension that contains a specified member."
             aFunction.Syntax = "«Member».Dimension"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "[1998].Dimension returns Time"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
-            aFunction.Keyword = "Dimensions"
+            aFunction.DisplayName = "Dimensions"
             aFunction.Name = "Dimension - Numeric"
             aFunction.Description = "Returns the dimension whose zero-based position within the cube is specified by a numeric expression."
             aFunction.Syntax = "Dimensions(«Numeric Expression»)"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             ' Positions are zero-based with Measures first: Measures is 0, Time is 1, Region is 2,
             ' Product is 3.
             aFunction.Example = "If dimensions Time, Region, and Product are added to a cube (in that order), then Dimensions(2) returns Region (Measures is always Dimensions(0))."
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
-            aFunction.Keyword = "Dimensions"
+            aFunction.DisplayName = "Dimensions"
             aFunction.Name = "Dimension - String"
             aFunction.Description = "Returns the dimension whose name is specified by a string."
             aFunction.Syntax = "Dimensions(«String Expression»)"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             ' An empty string means the entry has no example, in the same way that an empty
             ' Caution means no caution.
             aFunction.Example = ""
@@ -143,19 +168,19 @@ Namespace Connectors.Olap
             ' In this group Name is set before Keyword. The order has no effect because each is a
             ' separate field.
             aFunction.Name = "Hierarchy - Level"
-            aFunction.Keyword = "Hierarchy"
+            aFunction.DisplayName = "Hierarchy"
             aFunction.Description = "Returns a level's hierarchy."
             aFunction.Syntax = "«Level».Hierarchy"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "[Year].Hierarchy returns Time.FiscalYear"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
             aFunction.Name = "Hierarchy - Memebr"
-            aFunction.Keyword = "Hierarchy"
+            aFunction.DisplayName = "Hierarchy"
             aFunction.Description = "Returns a member's hierarchy."
             aFunction.Syntax = "«Member».Hierarchy"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "[January].Hierarchy returns Time.FiscalYear"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
@@ -163,10 +188,10 @@ Namespace Connectors.Olap
             aFunction.Name = "Hierarchy - UniqueName"
             ' The keyword differs from the group name, so a lookup by keyword finds this entry
             ' under UniqueName rather than Hierarchy.
-            aFunction.Keyword = "UniqueName"
+            aFunction.DisplayName = "UniqueName"
             aFunction.Description = "Returns the unique name of a specified hierarchy."
             aFunction.Syntax = "«Hierarchy».UniqueName"
-            aFunction.Caution = "The UniqueName function returns the unique name of the object, not the name."
+            aFunction.Comment = "The UniqueName function returns the unique name of the object, not the name."
             aFunction.Example = "Time.[Fiscal Year].UniqueName"
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
@@ -182,13 +207,13 @@ Namespace Connectors.Olap
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
             aFunction.Name = "Level - Ancestors"
-            aFunction.Keyword = "Ancestors"
+            aFunction.DisplayName = "Ancestors"
             ' The description is built in two parts with a <BR> tag between the sentences. The
             ' Example text below uses the same tag.
             aFunction.Description = "Returns all ancestors of «Member» at the level specified in «Level»." & "<BR>"
             aFunction.Description = aFunction.Description & "The set of returned members must all be from the same hierarchy, but «Level» does not need to be a level of the same hierarchy as «Member»."
             aFunction.Syntax = "Ancestors(«Member», «Level»)"
-            aFunction.Caution = "Unlike the Ancestor function, Ancestors is a set value expression; it returns a set, not a member."
+            aFunction.Comment = "Unlike the Ancestor function, Ancestors is a set value expression; it returns a set, not a member."
             aFunction.Example = "If the Geography dimension includes levels Country, State, and City, the following functions return the following values:"
             ' Both appended example lines go through aFunctionTemp, which is set from aFunction
             ' before each append.
@@ -200,10 +225,10 @@ Namespace Connectors.Olap
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
             aFunction.Name = "Level - Member"
-            aFunction.Keyword = "Level"
+            aFunction.DisplayName = "Level"
             aFunction.Description = "Returns a member's level."
             aFunction.Syntax = "«Member».Level"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "If the Time dimension has levels All, Year, Quarter, Month, Week, and Day, then: <BR>" & _
                                 "<BR> January.Level returns the Month level. <BR> January.Level.Name returns the name of the Month level."
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
@@ -212,20 +237,20 @@ Namespace Connectors.Olap
             aFunction.Name = "Level - Numeric"
             ' The numeric and string forms share the keyword Levels and differ only by Name and
             ' Syntax.
-            aFunction.Keyword = "Levels"
+            aFunction.DisplayName = "Levels"
             aFunction.Description = "Returns the level whose position in a dimension is specified by a numeric expression."
             aFunction.Syntax = "«Dimension».Levels(«Numeric Expression»)"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             ' Level positions count from zero: All is 0, Year is 1, Quarter is 2.
             aFunction.Example = "If the Time dimension has levels All, Year, Quarter, Month, Week, and Day, then: <BR><BR> Time.Levels(2) returns the Quarter level."
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 
             aFunction = New PivotQueryFunction(aFunctionGroup, FuntionTypeEnum.Server)
             aFunction.Name = "Level - String"
-            aFunction.Keyword = "Levels"
+            aFunction.DisplayName = "Levels"
             aFunction.Description = "Returns the level whose name is specified by a string expression."
             aFunction.Syntax = "Levels(«String Expression»)"
-            aFunction.Caution = ""
+            aFunction.Comment = ""
             aFunction.Example = "Levels (Year)returns the Year level."
             aFunctionGroup.PivotQueryFunctions.Add(aFunction)
 

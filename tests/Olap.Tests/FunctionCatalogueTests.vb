@@ -2,10 +2,10 @@ Imports Cydalio.Connectors.Olap
 Imports Xunit
 
 ''' <summary>
-''' The DAX function catalogue the query editor offers: its groups, and the text each entry
+''' The DAX and MDX function catalogues the query editors offer: its groups, and the text each entry
 ''' puts in front of the user.
 ''' </summary>
-Public Class DAXFunctionsTests
+Public Class FunctionCatalogueTests
 
     <Fact>
     Public Sub ClientListsEachGroupOnceWithTheSyntaxAndExampleOfItsFunctions()
@@ -20,6 +20,15 @@ Public Class DAXFunctionsTests
         Assert.Same(Client, DateFunction.QueryClient)
         Dim Tooltip As String = DateFunction.Tooltip
         Assert.True(Tooltip.IndexOf("Returns the specified date") < Tooltip.IndexOf("DATE(«year»") AndAlso Tooltip.IndexOf("DATE(«year»") < Tooltip.IndexOf("=DATE(1800,1,2)"))
+    End Sub
+
+    <Fact>
+    Public Sub MdxClientListsItsGroupsWithTheSyntaxOfEachFunction()
+        Dim Client As New PivotQueryFunctionClient
+        Dim Names As List(Of String) = Client.PivotQueryFunctionGroups.ConvertAll(Function(Group) Group.DisplayName)
+        Assert.Equal({"Array Functions", "Dimension Functions", "Hierarchy Functions", "KPI Functions", "Level Functions", "Logical Functions", "Member Functions", "Numeric Functions", "Other Functions", "Set Functions", "String Functions", "Tuple Functions", "Type Conversion Functions"}, Names.ToArray())
+        Assert.Equal("Ancestor(«Member», «Level»)", Client.PivotQueryFunctionGroups("Member Functions").PivotQueryFunctions("Ancestor").Syntax)
+        Assert.Equal("StrToSet(«String Expression»)", Client.PivotQueryFunctionGroups("Type Conversion Functions").PivotQueryFunctions("StrToSet").Syntax)
     End Sub
 
 End Class
