@@ -1289,6 +1289,25 @@ Namespace C1.Win.C1Ribbon
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
+
+        ''' <summary>The items of both panes, by name or position.</summary>
+        Public ReadOnly Property Panels As PaneList
+            Get
+                Return New PaneList(LeftPaneItems.Concat(RightPaneItems))
+            End Get
+        End Property
+
+        Public Class PaneList
+            Inherits List(Of RibbonItem)
+            Public Sub New(items As IEnumerable(Of RibbonItem))
+                MyBase.New(items)
+            End Sub
+            Default Public Overloads ReadOnly Property Item(name As String) As RibbonItem
+                Get
+                    Return Find(Function(i) i IsNot Nothing AndAlso i.Name = name)
+                End Get
+            End Property
+        End Class
     End Class
 
     ''' <summary>The form of the ribbon: a plain Form with the visual style the program sets.</summary>
