@@ -73,11 +73,11 @@ Public Class ConnectonCulture
                 Case LanguageEnum.Czech
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("cs-CZ")
                 ' Plain Dutch means the Netherlands. Belgium has its own value.
-                Case LanguageEnum.Dutch
+                Case LanguageEnum.Dutch_Netherlands
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("nl-NL")
                 Case LanguageEnum.Dutch_Belgium
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("nl-BE")
-                Case LanguageEnum.Portuguese
+                Case LanguageEnum.Portuguese_Brazil
                     ' Plain Portuguese maps to Brazil. Portugal has its own value.
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("pt-BR")
                 Case LanguageEnum.Portuguese_Portugal
@@ -88,7 +88,7 @@ Public Class ConnectonCulture
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("nn-NO")
                 Case LanguageEnum.Swedish
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("sv-SE")
-                Case LanguageEnum.Danish
+                Case LanguageEnum.Denmark
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("da-DK")
                 Case LanguageEnum.Russian
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("ru-RU")
@@ -114,7 +114,7 @@ Public Class ConnectonCulture
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("bs-BA")
                 Case LanguageEnum.Macedonian
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("mk-MK")
-                Case LanguageEnum.Croation
+                Case LanguageEnum.Croatian
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("hr-HR")
                 Case LanguageEnum.Serbian
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("sr-SP")
