@@ -460,6 +460,18 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
+        ''' <summary>How many characters wide the style's values show: the format applied to a large number with
+        ''' decimals (so "#,##0.00" gives 12), or 10 when the style has no number format.</summary>
+        Public Function CalcImprovedTextSize() As Integer
+            Dim f = Format
+            If f = "" Then Return 10
+            Try
+                Return Math.Max(1, (123456789.12345).ToString(f, CultureInfo.CurrentCulture).Length)
+            Catch ex As FormatException
+                Return Math.Max(1, f.Length)
+            End Try
+        End Function
+
         ''' <summary>Copies every value that other sets into this style.</summary>
         Public Sub MergeWith(other As CellStyle)
             If other Is Nothing Then Return

@@ -342,6 +342,15 @@ Namespace C1.Win.C1InputPanel
         Public Sub SelectAll()
             Box.SelectAll()
         End Sub
+        ''' <summary>The text as a value (what is assigned shows as its text).</summary>
+        Public Property Value As Object
+            Get
+                Return Box.Text
+            End Get
+            Set(value As Object)
+                Box.Text = Convert.ToString(value)
+            End Set
+        End Property
         ''' <summary>Earlier entries offered as the user types.</summary>
         Public Property AutoCompleteCustomSource As AutoCompleteStringCollection
             Get
@@ -445,6 +454,16 @@ Namespace C1.Win.C1InputPanel
             Set(value As Integer)
                 Combo.SelectedIndex = value
             End Set
+        End Property
+        ''' <summary>Appends an option with the text.</summary>
+        Public Sub AddItem(text As String)
+            Items.Add(New InputOption(text))
+        End Sub
+        ''' <summary>The position of the selected option (-1 when none).</summary>
+        Public ReadOnly Property SelectedValue_Get As Integer
+            Get
+                Return SelectedIndex
+            End Get
         End Property
         Public Property DropDownStyle As InputComboBoxStyle
             Get
