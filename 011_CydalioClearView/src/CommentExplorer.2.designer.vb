@@ -39,7 +39,7 @@ Partial Class CommentExplorer
         Me.TSButtonNew = New System.Windows.Forms.ToolStripMenuItem()
         Me.TSButtonOpen = New System.Windows.Forms.ToolStripMenuItem()
         Me.TSButtonSave = New System.Windows.Forms.ToolStripMenuItem()
-        Me.RTBComments = New Cydalio.Win.Controls.CPRichTextBox()
+        Me.RTBComments = New Cydalio.ClearView.CPRichTextBox()
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -249,5 +249,5 @@ Partial Class CommentExplorer
     End Sub
     Private WithEvents MainMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
-    Private WithEvents RTBComments As Win.Controls.CPRichTextBox
+    Private WithEvents RTBComments As CPRichTextBox
 End Class

@@ -260,7 +260,7 @@ Partial Public Class OlapReportBuilder
         Try
 
             Dim mvarReportSheetTypes As ReportSheetTypes
-            mvarReportSheetTypes = CType(ReportSheetTypes.GetAll(Win.OLAP.Source.CVDashboardLayoutEnum.Spreadsheet, mvarDataSource.Connection.Solution), ReportSheetTypes)
+            mvarReportSheetTypes = CType(GetReportSheetTypes(Win.OLAP.Source.CVDashboardLayoutEnum.Spreadsheet, mvarDataSource.Connection.Solution), ReportSheetTypes)
 
             If mvarReportSheetTypes Is Nothing Then
                 Return

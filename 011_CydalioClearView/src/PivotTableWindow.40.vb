@@ -75,7 +75,7 @@ Partial Public Class PivotTableWindow
 
             ' Only the first sheet type, its first group type and its first panel type are used,
             ' so the saved sheet holds just this one panel.
-            Dim mReportSheetTypes As Cydalio.Solutions.ReportSheetTypes = CType(Cydalio.Solutions.ReportSheetTypes.GetReportSheetTypes(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, mvarDataSource.DataSourceOptions.Solution), Cydalio.Solutions.ReportSheetTypes)
+            Dim mReportSheetTypes As Cydalio.Solutions.ReportSheetTypes = CType(PPCommonRoutines.GetReportSheetTypes(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, mvarDataSource.DataSourceOptions.Solution), Cydalio.Solutions.ReportSheetTypes)
 
             If mReportSheetTypes IsNot Nothing Then
 

@@ -93,7 +93,7 @@ Partial Public Class PowerMDXDesigner
             Dim myPanelType As ReportPanelType
 
             ' See if the report exists
-            Dim SheetTypes As ReportSheetTypes = CType(RepositoryReportSheetTypes(CVDashboardLayoutEnum.Undefined, Me.mvarDataSource.Parent.Parent), ReportSheetTypes)
+            Dim SheetTypes As ReportSheetTypes = CType(PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Undefined, Me.mvarDataSource.Parent.Parent), ReportSheetTypes)
 
             If SheetTypes Is Nothing Then Exit Sub
 

@@ -47,6 +47,21 @@ Partial Public Class PowerPanels
         End If
     End Sub
 
+    ''' <summary>
+    ''' Exports the document to Excel: straight into the data folder and opened (MyOpenInExcel),
+    ''' else saved where the user chooses.
+    ''' </summary>
+    Private Overloads Sub ExportTable(ByVal MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument, ByVal MySelectedPanel As Boolean, ByVal MyOpenInExcel As Boolean)
+        CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).ExportToExcel(MySelectedPanel, Not MyOpenInExcel)
+    End Sub
+
+    ''' <summary>
+    ''' Exports the document to Reporting Services.
+    ''' </summary>
+    Private Overloads Sub ExportTable(ByVal MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument, ByVal MySelectedPanel As Boolean)
+        CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).ExportToReportingServices(MySelectedPanel)
+    End Sub
+
     Private Sub OnRBSendMailNative(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = GetActiveDocument()
         If Not MyDocument Is Nothing Then

@@ -73,13 +73,13 @@ Partial Public Class PowerPanels
 
     ' The layout is resolved against the solution current at this call. If Me.Solution changes
     ' later, this method must run again to refresh the parameters.
-    RBNewDashboard_1X1.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_1X1, Me.Solution)
-    RBNewDashboard_2X1.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_2X1, Me.Solution)
-    RBNewDashboard_1X2.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution)
-    RBNewDashboard_2X2.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_4, Me.Solution)
-    RBNewDashboard_2X3.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_2X3, Me.Solution)
-    RBNewDashboard_3X2.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_3X2, Me.Solution)
-    RBNewDashboard_3X3.CommandParameter = GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_6, Me.Solution)
+    RBNewDashboard_1X1.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_1X1, Me.Solution)
+    RBNewDashboard_2X1.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_2X1, Me.Solution)
+    RBNewDashboard_1X2.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution)
+    RBNewDashboard_2X2.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_4, Me.Solution)
+    RBNewDashboard_2X3.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_2X3, Me.Solution)
+    RBNewDashboard_3X2.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_3X2, Me.Solution)
+    RBNewDashboard_3X3.CommandParameter = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_6, Me.Solution)
 
     ' Menu order is set here, not by the creation order above.
     MyParent.DropDownItems.Add(RBNewDashboard_1X1)
@@ -95,7 +95,7 @@ Partial Public Class PowerPanels
     Dim myDockDocument As DockMultiReport
 
     ' Clicking the split button itself always opens the 1X2 layout.
-    myDockDocument = New DockMultiReport(Me, DirectCast(GetPowerDashboardType(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution), ReportSheetTypes))
+    myDockDocument = New DockMultiReport(Me, DirectCast(PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.RPT_LAYOUT_1X2, Me.Solution), ReportSheetTypes))
     With myDockDocument
       .TabCaption = "Dashboard"
     End With

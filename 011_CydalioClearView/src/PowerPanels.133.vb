@@ -136,7 +136,7 @@ Partial Public Class PowerPanels
         If Not myReportSheet Is Nothing Then
             ' Uses the first sheet type offered for a single-sheet layout on the current
             ' document's data source. Nothing happens if no type is offered.
-            Dim mySpecialSheets As ReportSheetTypes = CurrentReportType(CVDashboardLayoutEnum.SingleSheet, myReportSheet.DataSource)
+            Dim mySpecialSheets As ReportSheetTypes = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.SingleSheet, myReportSheet.DataSource)
             If mySpecialSheets.Count > 0 Then
                 myReportSheet.CreateNewReportSheet(mySpecialSheets(0), True)
             End If

@@ -26,11 +26,11 @@ Partial Public Class PowerPanels
         ' surfaces an error.
         Try
             Select Case True
-                Case MySender Is RBHelp : WebBrowser("http://www.product-site.example")
-                Case MySender Is RBFAQ : WebBrowser("http://www.product-site.example/support/faq")
-                Case MySender Is RBServices : WebBrowser("http://www.product-site.example/support")
-                Case MySender Is RBVideos : WebBrowser("http://www.product-site.example/support/videos")
-                Case MySender Is RBPictures : WebBrowser("http://www.product-site.example/support/pictures")
+                Case MySender Is RBHelp : Process.Start("http://www.product-site.example")
+                Case MySender Is RBFAQ : Process.Start("http://www.product-site.example/support/faq")
+                Case MySender Is RBServices : Process.Start("http://www.product-site.example/support")
+                Case MySender Is RBVideos : Process.Start("http://www.product-site.example/support/videos")
+                Case MySender Is RBPictures : Process.Start("http://www.product-site.example/support/pictures")
                 Case MySender Is RBAbout
                     Dim Response As Boolean = False
                     ' The dialog is disposed at End Using, so its result is copied into Response

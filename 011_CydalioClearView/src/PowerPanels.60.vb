@@ -160,7 +160,7 @@ Partial Public Class PowerPanels
 
     Private Sub OnMenuPrint(ByVal MySender As Object, ByVal e As System.EventArgs)
         ' The panel is printed before the print actions are shown.
-        PrintPanel()
+        Print()
         ShowPrintActions()
     End Sub
 

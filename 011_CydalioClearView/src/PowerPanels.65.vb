@@ -96,7 +96,7 @@ Partial Public Class PowerPanels
 
 		SetWaitCursor()
 
-		PrintReport()
+		PrintDocument()
 
 	End Sub
 

@@ -138,7 +138,7 @@ Partial Public Class PowerSQLEditor
         Me.mvarSQLDBObjectsSource.DBConnection = Me.DBConnection
         Me.mvarSQLDBObjectsSource.Dock = DockStyle.Fill
         Me.mvarSQLDBObjectsSource.SQLTableEvents = Me.SQLBuilder
-        Me.mvarSQLDBObjectsSource.DBFields = MyDBServer
+        Me.mvarSQLDBObjectsSource.DBServer = MyDBServer
         Me.ISP_3RightContainer.Controls.Add(Me.mvarSQLDBObjectsSource)
 
         Me.InitialiseExplorers()

@@ -35,7 +35,7 @@ Partial Public Class PowerWindow
 
                 ' Only the first layout returned for the default dashboard is used. When none
                 ' is returned, no sheet is added.
-                myDashboardResults = GetDashboardLayout(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, myDocument.Solution)
+                myDashboardResults = PPCommonRoutines.GetReportSheetTypes(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, myDocument.Solution)
 
                 If myDashboardResults.Count > 0 Then
                     myDocument.AddReportSheet(myDashboardResults(0), True)

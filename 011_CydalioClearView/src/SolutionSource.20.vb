@@ -130,37 +130,37 @@ Partial Public Class SolutionSource
     MyNewDashBoardMenu1X1 = New ToolStripMenuItem(Replace("1X1 (2 Panels)", "Panels", SR.Panels))
     ' All items share OnNewDashboard, so the Tag, built from this layout and solution, is what
     ' tells them apart.
-    MyNewDashBoardMenu1X1.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard1X1, MySolution)
+    MyNewDashBoardMenu1X1.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard1X1, MySolution)
     AddHandler MyNewDashBoardMenu1X1.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu1X1)
 
     MyNewDashBoardMenu1X2 = New ToolStripMenuItem(Replace("1X2 (3 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu1X2.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard1X2, MySolution)
+    MyNewDashBoardMenu1X2.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard1X2, MySolution)
     AddHandler MyNewDashBoardMenu1X2.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu1X2)
 
     MyNewDashBoardMenu2X1 = New ToolStripMenuItem(Replace("2X1 (3 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu2X1.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard2X1, MySolution)
+    MyNewDashBoardMenu2X1.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard2X1, MySolution)
     AddHandler MyNewDashBoardMenu2X1.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu2X1)
 
     MyNewDashBoardMenu2X2 = New ToolStripMenuItem(Replace("2X2 (4 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu2X2.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard2X2, MySolution)
+    MyNewDashBoardMenu2X2.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard2X2, MySolution)
     AddHandler MyNewDashBoardMenu2X2.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu2X2)
 
     MyNewDashBoardMenu2x3 = New ToolStripMenuItem(Replace("2X3 (5 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu2x3.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard2X3, MySolution)
+    MyNewDashBoardMenu2x3.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard2X3, MySolution)
     AddHandler MyNewDashBoardMenu2x3.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu2x3)
 
     MyNewDashBoardMenu3X2 = New ToolStripMenuItem(Replace("3X2 (5 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu3X2.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard3X2, MySolution)
+    MyNewDashBoardMenu3X2.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard3X2, MySolution)
     AddHandler MyNewDashBoardMenu3X2.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu3X2)
 
     MyNewDashBoardMenu3X3 = New ToolStripMenuItem(Replace("3X3 (6 Panels)", "Panels", SR.Panels))
-    MyNewDashBoardMenu3X3.Tag = GetCVName(CVDashboardLayoutEnum.Dashboard3X3, MySolution)
+    MyNewDashBoardMenu3X3.Tag = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Dashboard3X3, MySolution)
     AddHandler MyNewDashBoardMenu3X3.Click, AddressOf OnNewDashboard
     MyParent.DropDownItems.Add(MyNewDashBoardMenu3X3)
   End Sub
