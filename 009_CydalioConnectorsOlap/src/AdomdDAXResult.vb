@@ -14,7 +14,7 @@ Imports Cydalio.Common
 ''' </summary>
 ''' <remarks></remarks>
 Public Class AdomdDAXResult
-    Implements IMDXResult, IDisposable
+    Implements IMDXResult, IDisposable, IDataResult, IResult
 #Region " MEMBER VARIABLES "
     Private mvarCube As Cube
     Private mvarParameters As Parameters
