@@ -799,7 +799,19 @@ Namespace C1.Win.C1Ribbon
                 Editor.Increment = value
             End Set
         End Property
-        Public Property Format As RibbonNumberFormat
+        Private mFormat As Object
+        ''' <summary>The number format: a format string ("n", "N2"...) or a RibbonNumberFormat; number formats
+        ''' show the thousands separator.</summary>
+        Public Property Format As Object
+            Get
+                Return mFormat
+            End Get
+            Set(value As Object)
+                mFormat = value
+                Dim text = If(TypeOf value Is RibbonNumberFormat, DirectCast(value, RibbonNumberFormat).ToString(), Convert.ToString(value))
+                Editor.ThousandsSeparator = text.StartsWith("n", StringComparison.OrdinalIgnoreCase) OrElse text.StartsWith("c", StringComparison.OrdinalIgnoreCase)
+            End Set
+        End Property
         Public Property TextAlign As HorizontalAlignment
             Get
                 Return Editor.TextAlign
