@@ -12,7 +12,6 @@ Imports C1.Win.C1Input
 Partial Public Class DockMultiReport
     Inherits Cydalio.Win.OLAP.Source.CVMultiReport
 
-    Private WithEvents DistributionExplorer As DistributionExplorer
 
     ''' <summary>
     ''' With MySelectedPanel True, only the first control of the active sheet source's MDIMenu

@@ -9,7 +9,7 @@ Partial Public Class PivotTableWindow
         Dim TempMeasure As Olap.Data.PivotMeasure = Nothing
         ' Returns before anything is cleared, so the previous menu items and button states
         ' stay as they are when the current pivot table has no dimension.
-        If Not Me.CurrentPivotTable.HasDimension() Then Exit Sub
+        If Not Me.PivotTable.HasDimension() Then Exit Sub
         SetMetadataProgress()
 
         'Clear

@@ -86,7 +86,7 @@ Partial Public Class PivotTableWindow
     ''' </summary>
     Private Sub OnPivotTableStyleChanged(ByVal MyStyle As C1.Win.C1FlexGrid.CellStyle)
         Dim PivotTable As Cydalio.Win.OLAP.PivotTable
-        PivotTable = Me.CurrentPivotTable
+        PivotTable = Me.PivotTable
 
         If Not PivotTable Is Nothing Then
             ResetStyle(MyStyle)

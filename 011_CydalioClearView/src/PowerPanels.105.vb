@@ -25,12 +25,12 @@ Partial Public Class PowerPanels
         ' The first true case wins, so a current pivot table takes precedence over a current
         ' rank-trend table. Here the choice follows the current tables, not the sender.
         Select Case True
-            Case Not CurrentPivotTable Is Nothing
+            Case Not Me.PivotTable Is Nothing
                 RTBSparklineLeft.Checked = RTBStaticFunctionsSparklinesLeft.Checked
                 RTBSparklineRight.Checked = RTBStaticFunctionsSparklinesRight.Checked
                 RTBSparklineTop.Checked = RTBStaticFunctionsSparklinesTop.Checked
                 RTBSparklineBottom.Checked = RTBStaticFunctionsSparklinesBottom.Checked
-            Case Not CurrentRankTrendTable Is Nothing
+            Case Not Me.RankTrendTable Is Nothing
                 RTBSparklineRankBehaviour.Checked = RTBShowRankTrendRankBehaviour.Checked
                 RTBSparklineRankTrend.Checked = RTBShowRankTrendRankTrend.Checked
                 RTBSparklineDataBehaviour.Checked = RTBShowRankTrendDataBehaviour.Checked
@@ -115,25 +115,25 @@ Partial Public Class PowerPanels
                     If MyItem.Position <> MyPosition Then Continue For
                     ' The current pivot and its hierarchies are checked per item. If either is
                     ' missing, every item is skipped and the list stays empty.
-                    If CurrentPivotTable Is Nothing Then Continue For
-                    If CurrentPivotTable.Hierarchies Is Nothing Then Continue For
+                    If Me.PivotTable Is Nothing Then Continue For
+                    If Me.PivotTable.Hierarchies Is Nothing Then Continue For
 
                     ' With measures on rows, a Left/Right series named "[Measures]" is skipped,
                     ' and a Top/Bottom series must name a hierarchy in the pivot. With measures on
                     ' columns the two rules swap sides.
-                    If CurrentPivotTable.MeasuresAxis = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasuresAxis = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
                         Select Case MyItem.Position
                             Case Cydalio.Win.OLAP.SparklinePosition.Left, Cydalio.Win.OLAP.SparklinePosition.Right
                                 ' String.Equals here is ordinal and case-sensitive, so
                                 ' "[measures]" would not be skipped.
                                 If String.Equals(MyItem.DataSeries, "[Measures]") Then Continue For
                             Case Cydalio.Win.OLAP.SparklinePosition.Top, Cydalio.Win.OLAP.SparklinePosition.Bottom
-                                If CurrentPivotTable.Hierarchies.Find(MyItem.DataSeries) Is Nothing Then Continue For
+                                If Me.PivotTable.Hierarchies.Find(MyItem.DataSeries) Is Nothing Then Continue For
                         End Select
                     Else
                         Select Case MyItem.Position
                             Case Cydalio.Win.OLAP.SparklinePosition.Left, Cydalio.Win.OLAP.SparklinePosition.Right
-                                If CurrentPivotTable.Hierarchies.Find(MyItem.DataSeries) Is Nothing Then Continue For
+                                If Me.PivotTable.Hierarchies.Find(MyItem.DataSeries) Is Nothing Then Continue For
                             Case Cydalio.Win.OLAP.SparklinePosition.Top, Cydalio.Win.OLAP.SparklinePosition.Bottom
                                 If String.Equals(MyItem.DataSeries, "[Measures]") Then Continue For
                         End Select

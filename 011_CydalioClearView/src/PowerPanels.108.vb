@@ -36,24 +36,24 @@ Partial Public Class PowerPanels
                 ' sparklines at this position, in list order, become series buttons.
                 For Each MySparkline As SparklineInfo In CType(SelectedObject.Sparklines, List(Of SparklineInfo))
                     If Not MySparkline.Position = SparklinePosition.Left Then Continue For
-                    If CurrentPivotTable Is Nothing Then Continue For
-                    If CurrentPivotTable.Layout Is Nothing Then Continue For
+                    If Me.PivotTable Is Nothing Then Continue For
+                    If Me.PivotTable.Layout Is Nothing Then Continue For
 
                     ' The measure and member tests swap with the measures axis. With measures
                     ' on rows, left/right series named under [Measures] are dropped and
                     ' top/bottom series must exist in the layout. Otherwise left/right series
                     ' must exist in the layout and top/bottom [Measures] series are dropped.
-                    If CurrentPivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                         End Select
                     Else
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                         End Select
@@ -85,20 +85,20 @@ Partial Public Class PowerPanels
 
                 For Each MySparkline As SparklineInfo In CType(SelectedObject.Sparklines, List(Of SparklineInfo))
                     If Not MySparkline.Position = SparklinePosition.Right Then Continue For
-                    If CurrentPivotTable Is Nothing Then Continue For
-                    If CurrentPivotTable.Layout Is Nothing Then Continue For
+                    If Me.PivotTable Is Nothing Then Continue For
+                    If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If CurrentPivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                         End Select
                     Else
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                         End Select
@@ -122,20 +122,20 @@ Partial Public Class PowerPanels
 
                 For Each MySparkline As SparklineInfo In CType(SelectedObject.Sparklines, List(Of SparklineInfo))
                     If Not MySparkline.Position = SparklinePosition.Top Then Continue For
-                    If CurrentPivotTable Is Nothing Then Continue For
-                    If CurrentPivotTable.Layout Is Nothing Then Continue For
+                    If Me.PivotTable Is Nothing Then Continue For
+                    If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If CurrentPivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                         End Select
                     Else
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                         End Select
@@ -159,20 +159,20 @@ Partial Public Class PowerPanels
 
                 For Each MySparkline As SparklineInfo In CType(SelectedObject.Sparklines, List(Of SparklineInfo))
                     If Not MySparkline.Position = SparklinePosition.Bottom Then Continue For
-                    If CurrentPivotTable Is Nothing Then Continue For
-                    If CurrentPivotTable.Layout Is Nothing Then Continue For
+                    If Me.PivotTable Is Nothing Then Continue For
+                    If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If CurrentPivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                         End Select
                     Else
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
-                                If CurrentPivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
+                                If Me.PivotTable.Layout.FindMember(MySparkline.UniqueName) Is Nothing Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
                         End Select
@@ -208,7 +208,7 @@ Partial Public Class PowerPanels
 
         'Get Sparkline Selected Object
         If SelectedSparkline Is Nothing Then
-            If Not CurrentPivotTable Is Nothing Then
+            If Not Me.PivotTable Is Nothing Then
                 ' With a pivot table and no series picked, the handler leaves here, before the
                 ' rank-trend check below can pick a sparkline.
                 If RCBSparklineSeries.SelectedItem Is Nothing Then Return
@@ -221,7 +221,7 @@ Partial Public Class PowerPanels
 
             ' When a rank-trend table exists, the first pressed rank/data button in this order
             ' replaces any series picked above from the pivot table.
-            If Not CurrentRankTrendTable Is Nothing Then
+            If Not Me.RankTrendTable Is Nothing Then
                 Select Case True
                     Case RTBSparklineRankBehaviour.Pressed
                         SelectedSparkline = CType(SelectedObject.GetSparkline(SparklinePosition.RankBehaviour), SparklineInfo)

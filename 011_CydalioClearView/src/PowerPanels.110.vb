@@ -273,7 +273,7 @@ Partial Public Class PowerPanels
         ' comes first. If neither is set, the group stays empty.
         RGSelectedStyle.Items.Clear()
         Select Case True
-            Case Not CurrentPivotTable Is Nothing
+            Case Not Me.PivotTable Is Nothing
                 RGSelectedStyle.Items.Add(RLSelectedStyleTable)
                 RGSelectedStyle.Items.Add(RBStlyeAxisRow)
                 RGSelectedStyle.Items.Add(RBStlyeAxisColumn)
@@ -288,7 +288,7 @@ Partial Public Class PowerPanels
                 RGSelectedStyle.Items.Add(RBStyleMore)
             ' The rank layout reuses the table label, both axis buttons and the Options/More
             ' pair from the pivot layout. Only the controls between them are rank-specific.
-            Case Not CurrentRankTrendTable Is Nothing
+            Case Not Me.RankTrendTable Is Nothing
                 RGSelectedStyle.Items.Add(RLSelectedStyleTable)
                 RGSelectedStyle.Items.Add(RBStlyeAxisRow)
                 RGSelectedStyle.Items.Add(RBStlyeAxisColumn)

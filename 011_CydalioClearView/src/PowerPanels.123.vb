@@ -139,10 +139,10 @@ Partial Public Class PowerPanels
             If Not objSmartPanel Is Nothing AndAlso objSmartPanel.VisibleControls.Count > 0 Then
                 ' The first true Case wins, so a missing pivot table falls through to Case Else.
                 Select Case True
-                    Case Not Me.CurrentPivotTable Is Nothing
-                        If Me.CurrentPivotTable.UsageMode = Solutions.QueryUsageMode.Analysis Then
+                    Case Not Me.PivotTable Is Nothing
+                        If Me.PivotTable.UsageMode = Solutions.QueryUsageMode.Analysis Then
                             If Me.CubeObjectsExplorer.ItemsRequireInitialisation Then
-                                Me.CubeObjectsExplorer.IntializeDataExplorer(Me.CurrentPivotTable, False)
+                                Me.CubeObjectsExplorer.IntializeDataExplorer(Me.PivotTable, False)
                             End If
                         Else
                             If Me.CubeObjectsExplorer.ItemsRequireInitialisation Then

@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
 
         Select Case MyDataSourceType
             Case "MSOLAP"
-                Dim myPivotTable As PivotTable = CType(Me.CurrentPivotTable, PivotTable)
+                Dim myPivotTable As PivotTable = CType(Me.PivotTable, PivotTable)
                 Dim myQuery As IQuery = Nothing
                 If myPivotTable IsNot Nothing Then
                     myQuery = myPivotTable
@@ -45,7 +45,7 @@ Partial Public Class PowerPanels
                 End If
 
             Case "MSSQL"
-                Dim myOLAPSource As PivotTable = CType(Me.CurrentPivotTable, PivotTable)
+                Dim myOLAPSource As PivotTable = CType(Me.PivotTable, PivotTable)
                 Dim mySourceQuery As IQuery = Nothing
                 If myOLAPSource IsNot Nothing Then
                     mySourceQuery = myOLAPSource

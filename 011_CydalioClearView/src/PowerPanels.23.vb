@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
     Private Sub OnRTBGridLinesAxisX(MySender As Object, e As System.EventArgs)
         ' With no current graph, or a hidden one, nothing is changed and the toggles keep
         ' their state.
-        Dim MyPivotGraph As PivotGraph = CType(CurrentPivotGraph, PivotGraph)
+        Dim MyPivotGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
         If MyPivotGraph Is Nothing Then Return
         If Not MyPivotGraph.Visible Then Return
         If MySender Is Nothing Then Return
@@ -110,25 +110,25 @@ Partial Public Class PowerPanels
         ' toggles are still set again from the chart's current state.
         Select Case True
             Case MySender Is RTBGridLinesAxisXNone
-                CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible = False
-                CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible = False
+                Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible = False
+                Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible = False
             Case MySender Is RTBGridLinesAxisXMajor
-                CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible = True
-                CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible = False
+                Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible = False
             Case MySender Is RTBGridLinesAxisXMinor
-                CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible = False
-                CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible = False
+                Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible = True
             Case MySender Is RTBGridLinesAxisXBoth
-                CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible = True
-                CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible = True
         End Select
 
         ' The toggles come from the two Visible flags. For example, major on and minor off
         ' presses only Major. Major and minor both on presses Major, Minor and Both together.
         ' Both off presses only None.
-        RTBGridLinesAxisXNone.Pressed = Not (CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible OrElse CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible)
-        RTBGridLinesAxisXMajor.Pressed = CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible
-        RTBGridLinesAxisXMinor.Pressed = CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible
-        RTBGridLinesAxisXBoth.Pressed = CurrentPivotGraph.ChartArea.AxisX.GridMajor.Visible AndAlso CurrentPivotGraph.ChartArea.AxisX.GridMinor.Visible
+        RTBGridLinesAxisXNone.Pressed = Not (Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible OrElse Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible)
+        RTBGridLinesAxisXMajor.Pressed = Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible
+        RTBGridLinesAxisXMinor.Pressed = Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible
+        RTBGridLinesAxisXBoth.Pressed = Me.PivotGraph.ChartArea.AxisX.GridMajor.Visible AndAlso Me.PivotGraph.ChartArea.AxisX.GridMinor.Visible
     End Sub
 End Class

@@ -51,8 +51,8 @@ Partial Public Class PowerPanels
 
     If MySender Is Nothing Then Exit Sub
 
-    ' CType throws if CurrentPivotGraph is neither a PivotGraph nor Nothing.
-    MyGraph = CType(CurrentPivotGraph, PivotGraph)
+    ' CType throws if Me.PivotGraph is neither a PivotGraph nor Nothing.
+    MyGraph = CType(Me.PivotGraph, PivotGraph)
     If MyGraph Is Nothing Then Exit Sub
 
     ' Senders are matched by reference, and only the first matching case applies. A sender that
@@ -131,7 +131,7 @@ Partial Public Class PowerPanels
 
     If MySender Is Nothing Then Exit Sub
 
-    MyGraph = CType(CurrentPivotGraph, PivotGraph)
+    MyGraph = CType(Me.PivotGraph, PivotGraph)
     If MyGraph Is Nothing Then Exit Sub
 
     ' Both are cleared first so that at most one stays pressed, making the pair act like option

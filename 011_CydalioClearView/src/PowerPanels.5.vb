@@ -15,22 +15,22 @@ Partial Public Class PowerPanels
             If MySender Is Nothing Then Exit Sub
 
             'Proceed only if there is a currently selected PT Cell
-            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
-            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
             'Proceed only if the single cell is a measure
-            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
-            If CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
             Dim MyMeasure As Olap.Data.PivotMeasure
-            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+            MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
             Dim MyDialog As DialogIconSetRules
-            MyDialog = New DialogIconSetRules(Me, CurrentPivotTable, MyMeasure)
+            MyDialog = New DialogIconSetRules(Me, Me.PivotTable, MyMeasure)
 
             ' Formatting is applied again only when the rules dialog returns OK. The Finally
             ' disposes the dialog on OK, on cancel or on an exception.
             Try
                 With MyDialog
                     If .ShowDialog(Me) = DialogResult.OK Then
-                        CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.PivotTableSetMeasureFormatting, MyMeasure)
+                        Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.PivotTableSetMeasureFormatting, MyMeasure)
                     End If
                 End With
             Finally
@@ -48,14 +48,14 @@ Partial Public Class PowerPanels
             If MySender Is Nothing Then Exit Sub
 
             'Proceed only if there is a currently selected PT Cell
-            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
-            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
             'Proceed only if is a pivot measure
-            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
 
-            If CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
             Dim MyMeasure As Olap.Data.PivotMeasure
-            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+            MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
 
             ' All three toggles are cleared first, so that after the resync below at most the one
             ' matching the measure's scope stays checked.
@@ -64,16 +64,16 @@ Partial Public Class PowerPanels
             RBIconSetsSet.Checked = False
 
             If MySender Is RBIconSetsNone Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveIconSet, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveIconSet, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsSeries Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSeries, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSeries, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsSet Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSet, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSet, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsView Then
                 ' The View button applies no formatting. It shows the conditional explorer for
                 ' this measure and leaves before the toggle resync.
                 OnShowConditionalExplorer(Nothing, System.EventArgs.Empty)
-                Call ConditionalExplorer.NumberFormatPanel.Refresh(CurrentPivotTable, MyMeasure)
+                Call ConditionalExplorer.NumberFormatPanel.Refresh(Me.PivotTable, MyMeasure)
                 Exit Sub
             End If
 
@@ -93,13 +93,13 @@ Partial Public Class PowerPanels
             If MySender Is Nothing Then Exit Sub
 
             'Proceed only if there is a currently selected PT Cell
-            If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
-            If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+            If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
             'Proceed only if is a pivot measure
-            If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
-            If CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
             Dim MyMeasure As Olap.Data.PivotMeasure
-            MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+            MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
 
             ' Cleared before applying so that the resync below leaves only the toggle matching the
             ' measure's data bar scope checked.
@@ -108,11 +108,11 @@ Partial Public Class PowerPanels
             RBDataBarsSet.Checked = False
 
             If MySender Is RBDataBarsNone Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveDatabar, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveDatabar, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBDataBarsSeries Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSeries, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSeries, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBDataBarsSet Then
-                CurrentPivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSet, CurrentPivotTable.SelectedObject)
+                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSet, Me.PivotTable.SelectedObject)
             End If
 
             ' The data bar scope is read back from the measure after the operation, so the toggles
@@ -133,14 +133,14 @@ Partial Public Class PowerPanels
     Private Sub OnRBDataBarColorChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         If mvarFirstPass Then Exit Sub 'On startup do not respond to events
         'Proceed only if there is a currently selected PT Cell
-        If Not CurrentPivotTable.HasSelectedPivotMeasure Then Exit Sub
+        If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
 
-        If CurrentPivotTable.SelectedObject Is Nothing Then Exit Sub
+        If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
         'Check whether PT has selected measure
-        If CurrentPivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+        If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
 
         Dim MyMeasure As Olap.Data.PivotMeasure
-        MyMeasure = CType(CurrentPivotTable.SelectedObject, Olap.Data.PivotMeasure)
+        MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
         'Check whether the measure has databar
         If Not MyMeasure.HasDataBars Then Exit Sub
         Dim MyBar As Olap.Data.PivotDataBar
@@ -154,7 +154,7 @@ Partial Public Class PowerPanels
                 ElseIf MySender Is RCBDataBarsLineColor Then
                     MyBar.BorderColor = RCBDataBarsLineColor.Color
                 End If
-                MyPT = CurrentPivotTable
+                MyPT = Me.PivotTable
                 ' The colour is written straight onto the measure's bar object, and this otherwise
                 ' empty BeginUpdate/EndUpdate pair is what makes the pivot table show the new
                 ' colour.

@@ -20,7 +20,7 @@ Partial Public Class PowerPanels
         Dim item As Object = Nothing
         Dim btn As C1.Win.C1Ribbon.RibbonToggleButton = Nothing
 
-        Me.ctgGraphTools.Visible = (Not Me.CurrentPivotGraph Is Nothing)
+        Me.ctgGraphTools.Visible = (Not Me.PivotGraph Is Nothing)
         Me.ctgPivotTableTools.Visible = (Not MyPivotTable Is Nothing)
         Me.ctgSparklineTools.Visible = False
 
@@ -196,7 +196,7 @@ Partial Public Class PowerPanels
 
         End If
 
-        If Not Me.CurrentPivotGraph Is Nothing Then
+        If Not Me.PivotGraph Is Nothing Then
             Me.InitialisePivotGraphMenus()
         End If
 

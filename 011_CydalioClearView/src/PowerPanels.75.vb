@@ -21,7 +21,7 @@ Partial Public Class PowerPanels
         Dim SparklineApplied As Boolean
         ' Nothing changes unless there is a sender and an active pivot table.
         If MySender Is Nothing Then Return
-        PivotTable = CType(CurrentPivotTable, Cydalio.Win.OLAP.PivotTable)
+        PivotTable = CType(Me.PivotTable, Cydalio.Win.OLAP.PivotTable)
         If PivotTable Is Nothing Then Return
         SparklineSet = False
         'Set the values for static functions

@@ -34,7 +34,7 @@ Partial Public Class PowerPanels
         Dim ObjectDataSource As Solutions.DataSource
         Dim dlgChangeDataSource As FormPivotChangeDataSource
 
-        PivotTable = CurrentPivotTable
+        PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
         ' Only pivot tables in the default query usage mode can change source or open the MDX
         ' designer.
@@ -77,7 +77,7 @@ Partial Public Class PowerPanels
         Dim PivotTable As PivotTable
         Dim PowerMDXDesigner As PowerMDXDesigner
 
-        PivotTable = CurrentPivotTable
+        PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
         If PivotTable.PivotTablePanel Is Nothing Then Exit Sub
         If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Default Then Exit Sub
@@ -108,7 +108,7 @@ Partial Public Class PowerPanels
         ' While mvarFirstPass is set, this handler does nothing.
         If mvarFirstPass Then Exit Sub
 
-        PivotTable = CurrentPivotTable
+        PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
         If PivotTable.Panel Is Nothing Then Exit Sub
 
@@ -131,7 +131,7 @@ Partial Public Class PowerPanels
 
         If mvarFirstPass Then Exit Sub
 
-        PivotTable = CurrentPivotTable
+        PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
         If PivotTable.Panel Is Nothing Then Exit Sub
 

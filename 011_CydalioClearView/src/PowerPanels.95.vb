@@ -72,9 +72,9 @@ Partial Public Class PowerPanels
 
                 ' Select Case True takes the first true case. An open pivot table wins over the
                 ' segmentation control, and only one of them is refreshed.
-                Case CurrentPivotTable IsNot Nothing
+                Case Me.PivotTable IsNot Nothing
 
-                    PivotTableO = CurrentPivotTable
+                    PivotTableO = Me.PivotTable
                     If PivotTableO Is Nothing Then Exit Sub
                     If PivotTableO.SegmentList Is Nothing Then Exit Sub
                     ' Exiting here also skips the view-button, explorer and type-button updates

@@ -307,8 +307,8 @@ Partial Public Class PowerPanels
 			' no measures it stays empty and nothing is selected. Otherwise the first measure
 			' becomes the selection.
 			lvarButtonsFound = False
-			If CurrentPivotTable IsNot Nothing AndAlso CurrentPivotTable.PivotTable IsNot Nothing Then
-				lvarPivotMeasures = CType(CurrentPivotTable.PivotTable.PivotMeasures, PivotMeasures)
+			If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotTable IsNot Nothing Then
+				lvarPivotMeasures = CType(Me.PivotTable.PivotTable.PivotMeasures, PivotMeasures)
 				If lvarPivotMeasures IsNot Nothing AndAlso lvarPivotMeasures.Count > 0 Then
 					For Each lvarPivotMeasure In lvarPivotMeasures
 						' Selection Menu Option
@@ -338,13 +338,13 @@ Partial Public Class PowerPanels
 		RTBIcons.Checked = False
 
 		' With no pivot table the menus exist but stay hidden and unchecked.
-		If CurrentPivotTable Is Nothing Then
+		If Me.PivotTable Is Nothing Then
 			mvarSnapshotChanged = False
 			Return
 		End If
 
 		' Simple Snapshot Setter type
-		Select Case CurrentPivotTable.Snapshot.SetterType
+		Select Case Me.PivotTable.Snapshot.SetterType
 			Case SnapShotSetterType.None
 				RTBNone.Checked = True
 			Case SnapShotSetterType.Simple
@@ -380,19 +380,19 @@ Partial Public Class PowerPanels
 			lvarColorState = CType(lvarSelectedColor.Tag, SnapshotSimpleColors)
 			Select Case lvarColorState
 				Case SnapshotSimpleColors.Positive
-					RCBSimpleForeColor.Color = CurrentPivotTable.Snapshot.PositiveForeColor
-					RCBSimpleBackColor.Color = CurrentPivotTable.Snapshot.PositiveBackColor
+					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.PositiveForeColor
+					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.PositiveBackColor
 				Case SnapshotSimpleColors.Negative
-					RCBSimpleForeColor.Color = CurrentPivotTable.Snapshot.NegativeForeColor
-					RCBSimpleBackColor.Color = CurrentPivotTable.Snapshot.NegativeBackColor
+					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.NegativeForeColor
+					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.NegativeBackColor
 				Case SnapshotSimpleColors.NoChange
-					RCBSimpleForeColor.Color = CurrentPivotTable.Snapshot.NoChangeForeColor
-					RCBSimpleBackColor.Color = CurrentPivotTable.Snapshot.NoChangeBackColor
+					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.NoChangeForeColor
+					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.NoChangeBackColor
 			End Select
-			If CurrentPivotTable IsNot Nothing Then
+			If Me.PivotTable IsNot Nothing Then
 				' The snapshot is refreshed before the table is redrawn.
-				CurrentPivotTable.RefreshSnapshot()
-				CurrentPivotTable.Refresh()
+				Me.PivotTable.RefreshSnapshot()
+				Me.PivotTable.Refresh()
 			End If
 		End If
 
@@ -406,7 +406,7 @@ Partial Public Class PowerPanels
 					If lvarSelectedIconItem.Tag.GetType Is GetType(SnapshotSimpleIcons) Then
 						lvarSelectedIcon = TryCast(lvarSelectedIconItem, RibbonButton)
 						If lvarSelectedIcon IsNot Nothing Then
-							If CType(lvarSelectedIcon.Tag, SnapshotSimpleIcons) = CurrentPivotTable.Snapshot.SimpleIcons Then
+							If CType(lvarSelectedIcon.Tag, SnapshotSimpleIcons) = Me.PivotTable.Snapshot.SimpleIcons Then
 								RCBSimpleIcons.SelectedItem = lvarSelectedIcon
 								Exit For
 							End If
@@ -470,9 +470,9 @@ Partial Public Class PowerPanels
 					RTBIconFlat.SmallImage = ImageList.Images(148)
 					RTBIconUp.SmallImage = ImageList.Images(146)
 			End Select
-			If CurrentPivotTable IsNot Nothing Then
-				CurrentPivotTable.RefreshSnapshot()
-				CurrentPivotTable.Refresh()
+			If Me.PivotTable IsNot Nothing Then
+				Me.PivotTable.RefreshSnapshot()
+				Me.PivotTable.Refresh()
 			End If
 		End If
 

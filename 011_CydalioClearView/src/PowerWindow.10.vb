@@ -4,7 +4,7 @@ Partial Public Class PowerWindow
 #Region "Distribution Analysis"
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Private Sub InitialiseDistribution()
-        Dim pt As Cydalio.Win.OLAP.PivotTable = Me.CurrentPivotTable
+        Dim pt As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
         If pt Is Nothing Then
             Return
         End If

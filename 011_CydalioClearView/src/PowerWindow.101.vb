@@ -227,7 +227,7 @@ Partial Public Class PowerWindow
 
             ' A pressed behaviour button replaces the selected series, and if none is pressed the
             ' series stays. When several are pressed, the first one in this order wins.
-            If CurrentPivotTable IsNot Nothing Then
+            If Me.PivotTable IsNot Nothing Then
                 Select Case True
                     Case RTBSparklineRankBehaviour.Pressed
                         mySparklineInfo = CType(mySparklinesI.Item(SparklinePosition.RankBehaviour), SparklineInfo)

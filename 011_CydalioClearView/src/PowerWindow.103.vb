@@ -245,7 +245,7 @@ Partial Public Class PowerWindow
         ' Select Case True takes the first case that is true. When both a pivot table and a
         ' rank/trend table are current, only the pivot items are shown.
         Select Case True
-            Case Me.CurrentPivotTable IsNot Nothing
+            Case Me.PivotTable IsNot Nothing
                 ' Each label is added just before its buttons, so it reads as the heading of that
                 ' section. Changing the Add order changes the layout.
                 Me.RMTableStyle.Items.Add(RLSelectedStyleTable)
@@ -264,7 +264,7 @@ Partial Public Class PowerWindow
             ' The rank/trend menu reuses the Table label, the row and column header buttons, and
             ' the More entry from the pivot menu. The data and total items appear only for pivot
             ' tables, and the rank items only here.
-            Case Me.CurrentRankTrendTable IsNot Nothing
+            Case Me.RankTrendTable IsNot Nothing
                 Me.RMTableStyle.Items.Add(RLSelectedStyleTable)
                 Me.RMTableStyle.Items.Add(RBStlyeAxisRow)
                 Me.RMTableStyle.Items.Add(RBStlyeAxisColumn)

@@ -26,7 +26,7 @@ Partial Public Class PowerWindow
 
     Public ReadOnly Property DistributionAnalysis() As Cydalio.Olap.Data.IDistributionAnalysis Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.DistributionAnalysis
         Get
-            Dim PT As Cydalio.Win.OLAP.PivotTable = CurrentPivotTable
+            Dim PT As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
             If PT Is Nothing Then Return Nothing
             If PT.PivotTableSource Is Nothing Then Return Nothing
             If PT.PivotTableSource.FieldAxesCount <= 0 Then Return Nothing
@@ -60,7 +60,7 @@ Partial Public Class PowerWindow
         RSBDistributionSelected.Tag = Nothing
         RSBDistributionSelected.Items.Clear()
 
-        Dim PT As Cydalio.Win.OLAP.PivotTable = CurrentPivotTable
+        Dim PT As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
         If PT Is Nothing Then Exit Sub
         If PT.PivotTableSource Is Nothing Then Exit Sub
         If PT.PivotTableSource.FieldAxesCount <= 0 Then Exit Sub

@@ -29,10 +29,10 @@ Partial Public Class PowerWindow
             isTable = Not smartPanel Is Nothing AndAlso smartPanel.Items.Count > 0
 
             If isTable Then
-                If Not Me.CurrentPivotTable Is Nothing Then
-                    If Me.CurrentPivotTable.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.PivotTable Then
+                If Not Me.PivotTable Is Nothing Then
+                    If Me.PivotTable.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.PivotTable Then
                         If Me.CubeObjectsExplorer.Visible Then
-                            Me.CubeObjectsExplorer.IntializeDataExplorer(CType(Me.CurrentPivotTable, Cydalio.Win.OLAP.PivotTable), False)
+                            Me.CubeObjectsExplorer.IntializeDataExplorer(CType(Me.PivotTable, Cydalio.Win.OLAP.PivotTable), False)
                         End If
                     Else
                         ' A non-pivot query or a missing pivot table hides the explorer but keeps

@@ -33,8 +33,6 @@ Partial Public Class PowerWindow
     Implements ILocalization
     Implements IColorSchema
 
-    Public WithEvents Segmentation As Cydalio.Olap.Data.Segmentation
-    Public WithEvents Graph3DStylesExplorer As Graph3DStylesExplorer
 
 #Region "Ribbon"
     ''' <summary>

@@ -389,7 +389,7 @@ Partial Public Class PowerWindow
                     Return
                 End If
 
-                myPivotTable = CurrentPivotTable
+                myPivotTable = Me.PivotTable
 
                 If myPivotTable Is Nothing Then
                     Return

@@ -14,7 +14,7 @@ Partial Public Class PowerWindow
         ' Without a sender or a current graph, the buttons and legend stay unchanged.
         If MySender Is Nothing Then Exit Sub
 
-        PivotGraph = CType(CurrentPivotGraph, Win.OLAP.PivotGraph)
+        PivotGraph = CType(Me.PivotGraph, Win.OLAP.PivotGraph)
         If PivotGraph Is Nothing Then Exit Sub
 
         ' All five buttons are cleared first so that at most one stays checked afterwards.
@@ -67,7 +67,7 @@ Partial Public Class PowerWindow
     Private Sub OnRBLegendStyle(ByVal sender As Object, ByVal e As EventArgs)
         Dim PivotGraph As Win.OLAP.PivotGraph
 
-        PivotGraph = CType(CurrentPivotGraph, Win.OLAP.PivotGraph)
+        PivotGraph = CType(Me.PivotGraph, Win.OLAP.PivotGraph)
         If (PivotGraph Is Nothing) Then Exit Sub
 
         If Not GraphStylesExplorer1.Visible Then GraphStylesExplorer1.Visible = True

@@ -44,10 +44,10 @@ Partial Public Class PowerWindow
         If Not RBExplorerPivotMain.Tag.GetType Is GetType(PivotMeasure) Then
             Return
         End If
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             Return
         End If
-        Me.CurrentPivotTable.DoOperation(PivotTableOperations.ShowNewException, RBExplorerPivotMain.Tag)
+        Me.PivotTable.DoOperation(PivotTableOperations.ShowNewException, RBExplorerPivotMain.Tag)
     End Sub
 
     ''' <summary>
@@ -59,7 +59,7 @@ Partial Public Class PowerWindow
         If MySender Is Nothing Then
             Return
         End If
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             Return
         End If
         If RBExplorerPivotMain.Tag Is Nothing Then
@@ -116,7 +116,7 @@ Partial Public Class PowerWindow
         If Exception.Connector = PivotExceptionConnector.None Then
             Return
         End If
-        Me.CurrentPivotTable.DoOperation(PivotTableOperations.ShowNewException, Exception)
+        Me.PivotTable.DoOperation(PivotTableOperations.ShowNewException, Exception)
     End Sub
 
     Private Sub OnEditException(ByVal MySender As Object, ByVal e As EventArgs)
@@ -132,14 +132,14 @@ Partial Public Class PowerWindow
         If RB.Tag Is Nothing Then
             Return
         End If
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             Return
         End If
         ' A PivotException tag edits that exception; a PivotMeasure tag is handed to
         ' QEditException instead.
         Select Case True
             Case RB.Tag.GetType Is GetType(PivotException)
-                Me.CurrentPivotTable.DoOperation(PivotTableOperations.EditException, RB.Tag)
+                Me.PivotTable.DoOperation(PivotTableOperations.EditException, RB.Tag)
             Case RB.Tag.GetType Is GetType(PivotMeasure)
                 Me.QEditException(CType(RB.Tag, PivotMeasure))
         End Select
@@ -157,16 +157,16 @@ Partial Public Class PowerWindow
         If RB.Tag Is Nothing Then
             Return
         End If
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             Return
         End If
         ' Both tag types go to DeleteException with the tag itself, so the pivot table receives
         ' either an exception or a measure.
         Select Case True
             Case RB.Tag.GetType Is GetType(PivotException)
-                Me.CurrentPivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
+                Me.PivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
             Case RB.Tag.GetType Is GetType(PivotMeasure)
-                Me.CurrentPivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
+                Me.PivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
         End Select
     End Sub
 
@@ -182,14 +182,14 @@ Partial Public Class PowerWindow
         If rb.Tag Is Nothing Then
             Return
         End If
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             Return
         End If
         ' Only exception tags can be viewed; the explorer is opened first, then the exception is
         ' shown in it.
         If rb.Tag.GetType Is GetType(PivotException) Then
             OnRBExplorerConditional(Nothing, EventArgs.Empty)
-            Me.HLCexplorers.ConditionalExplorer.ShowException(Me.CurrentPivotTable, CType(rb.Tag, PivotException))
+            Me.HLCexplorers.ConditionalExplorer.ShowException(Me.PivotTable, CType(rb.Tag, PivotException))
         End If
     End Sub
 

@@ -46,7 +46,7 @@ Partial Public Class PowerWindow
 		If MySender Is Nothing Then Exit Sub
 		' CType throws if the current pivot table is not a PivotGraph3D, so this handler assumes a
 		' 3D graph is active; only a missing table reaches the check below.
-		Dim MyPivotGraph3D As PivotGraph3D = CType(CurrentPivotTable, PivotGraph3D)
+		Dim MyPivotGraph3D As PivotGraph3D = CType(Me.PivotTable, PivotGraph3D)
 		If MyPivotGraph3D Is Nothing Then Exit Sub
 		If Not Graph3DStylesExplorer.Visible Then Graph3DStylesExplorer.Visible = True
 		Panels.SelectExplorer(Graph3DStylesExplorer)

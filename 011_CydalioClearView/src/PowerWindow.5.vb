@@ -21,7 +21,7 @@ Partial Public Class PowerWindow
         Dim MyPivotMeasures As PivotMeasures = Nothing
         Dim MyDialogSelectPivotMeasure As DialogSelectPivotMeasure = Nothing
 
-        Dim MyPivotTable As Cydalio.Win.OLAP.PivotTable = CurrentPivotTable()
+        Dim MyPivotTable As Cydalio.Win.OLAP.PivotTable = Me.PivotTable()
 
         'CONDITION
         If MyPivotTable Is Nothing Then
@@ -249,13 +249,13 @@ Partial Public Class PowerWindow
             Exit Sub
         ElseIf RMExceptMeasure.Tag.GetType IsNot GetType(PivotMeasure) Then
             Exit Sub
-        ElseIf CurrentPivotTable() Is Nothing Then
+        ElseIf Me.PivotTable() Is Nothing Then
             Exit Sub
         End If
 
         ' The operation runs before the button refresh, so the button reflects the format after
         ' removal.
-        Me.CurrentPivotTable.PerformOperation(Cydalio.Win.OLAP.PivotTableOperations.RemoveFormat, RMExceptMeasure.Tag)
+        Me.PivotTable.PerformOperation(Cydalio.Win.OLAP.PivotTableOperations.RemoveFormat, RMExceptMeasure.Tag)
 
         MyPivotMeasure = RMExceptMeasure.Tag
 

@@ -182,7 +182,7 @@ Partial Public Class PowerWindow
     InitialiseRibbon()
     SetStatusBarMenus()
 
-    MyPivotTable = CType(Me.CurrentPivotTable, PivotTable)
+    MyPivotTable = CType(Me.PivotTable, PivotTable)
     MyFlag = Not (MyPivotTable Is Nothing)
 
     If (MyFlag = False) Then Exit Sub

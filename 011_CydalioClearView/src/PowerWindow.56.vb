@@ -165,7 +165,7 @@ Partial Public Class PowerWindow
                 Case ActionTypeEnum.DrillThrough
                     ' Drill-through reads its rows through the current pivot table. Without
                     ' one, nothing opens.
-                    MyPivotTable = Me.CurrentPivotTable
+                    MyPivotTable = Me.PivotTable
                     If MyPivotTable Is Nothing Then
                         Return
                     End If

@@ -27,14 +27,14 @@ Partial Public Class PowerWindow
         ' GetType() Is GetType(PivotMeasure) matches the exact type only, so a column of a
         ' type derived from PivotMeasure is ignored here.
         If Not Me.ActivePowerPanel.CurrentColumn.GetType() Is GetType(PivotMeasure) Then Exit Sub
-        If Me.CurrentPivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         '/**************************************************************************************************************************
         'And The Appropriate Action
         '/**************************************************************************************************************************
         Select Case True
             Case MySender Is RBFormatMore
-                DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.ConditionalFormatSelection, Me.ActivePowerPanel.CurrentColumn)
+                DoPivotTableOperation(Me.PivotTable, PivotTableOperations.ConditionalFormatSelection, Me.ActivePowerPanel.CurrentColumn)
             Case Else
                 ' The sender must be a RibbonButton whose Tag is a String, otherwise the casts
                 ' throw. A button with no Tag reaches the empty-key exit below.
@@ -45,7 +45,7 @@ Partial Public Class PowerWindow
                 ' The key is stored on the measure before the operation runs, so the operation
                 ' works with the new format.
                 DirectCast(Me.ActivePowerPanel.CurrentColumn, PivotMeasure).SetConditionalFormat(myKey)
-                DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.ConditionalFormatMeasure, Me.ActivePowerPanel.CurrentColumn)
+                DoPivotTableOperation(Me.PivotTable, PivotTableOperations.ConditionalFormatMeasure, Me.ActivePowerPanel.CurrentColumn)
         End Select
 
         '/**************************************************************************************************************************
@@ -68,7 +68,7 @@ Partial Public Class PowerWindow
             If Not Me.SelectedPowerPanel.IsPivotTable Then Exit Sub
             If Me.SelectedPowerPanel.CurrentColumn Is Nothing Then Exit Sub
             If Not Me.SelectedPowerPanel.CurrentColumn.GetType() Is GetType(PivotMeasure) Then Exit Sub
-            If CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
 
             '/**************************************************************************************************************************
             'Get The Appropriate Object
@@ -78,7 +78,7 @@ Partial Public Class PowerWindow
             '/**************************************************************************************************************************
             'And Load The Dialog
             '/**************************************************************************************************************************
-            Using myDialog As New DialogIconSetRules(CType(Me.CurrentPanel, IPowerPanel), CType(Me.CurrentPivotTable, Cydalio.Win.OLAP.PivotTable), mvarMeasure)
+            Using myDialog As New DialogIconSetRules(CType(Me.CurrentPanel, IPowerPanel), CType(Me.PivotTable, Cydalio.Win.OLAP.PivotTable), mvarMeasure)
                 ' This is a modal call, so IsDirty is read only after the user has closed the
                 ' dialog.
                 myDialog.ShowDialog(Me)
@@ -86,7 +86,7 @@ Partial Public Class PowerWindow
                 ' If the dialog was cancelled or nothing changed, no IconSetSpecific operation
                 ' or redraw happens.
                 If myDialog.IsDirty Then
-                    DoPivotTableOperation(CurrentPivotTable, PivotTableOperations.IconSetSpecific, mvarMeasure)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.IconSetSpecific, mvarMeasure)
                 End If
 
                 myDialog.Close()
@@ -107,7 +107,7 @@ Partial Public Class PowerWindow
             If Not Me.CurrentPowerPanel.IsPivotTable Then Exit Sub
             If Me.CurrentPowerPanel.CurrentColumn Is Nothing Then Exit Sub
             If Not Me.CurrentPowerPanel.CurrentColumn.GetType() Is GetType(PivotMeasure) Then Exit Sub
-            If Me.CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
 
             '/**************************************************************************************************************************
             'Get The Appropriate Object
@@ -125,16 +125,16 @@ Partial Public Class PowerWindow
             '/**************************************************************************************************************************
             Select Case True
                 Case MySender Is RBIconSetsNone
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.IconSetRemove, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.IconSetRemove, Me.CurrentPowerPanel.CurrentColumn)
                 Case MySender Is RBIconSetsSeries
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.IconSetAcrossSeries, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.IconSetAcrossSeries, Me.CurrentPowerPanel.CurrentColumn)
                 Case MySender Is RBIconSetsSet
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.IconSetEntireSet, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.IconSetEntireSet, Me.CurrentPowerPanel.CurrentColumn)
                 ' View reuses the dialog handler and passes the sender on so its Nothing check
                 ' passes. It then reloads the conditional explorer for the measure.
                 Case MySender Is RBIconSetsView
                     OnIconSetsClick(MySender, System.EventArgs.Empty)
-                    Me.ExplorerManager.ConditionalExplorer.LoadMeasure(Me.CurrentPivotTable, mvarMeasure)
+                    Me.ExplorerManager.ConditionalExplorer.LoadMeasure(Me.PivotTable, mvarMeasure)
                     ' Leaving here skips the scope step, so after View the three toggles stay
                     ' cleared.
                     Exit Sub
@@ -165,7 +165,7 @@ Partial Public Class PowerWindow
             If Not Me.CurrentPowerPanel.IsPivotTable Then Exit Sub
             If Me.CurrentPowerPanel.CurrentColumn Is Nothing Then Exit Sub
             If Not Me.CurrentPowerPanel.CurrentColumn.GetType() Is GetType(PivotMeasure) Then Exit Sub
-            If Me.CurrentPivotTable Is Nothing Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
 
             '/**************************************************************************************************************************
             'Get The Appropriate Object
@@ -183,11 +183,11 @@ Partial Public Class PowerWindow
             '/**************************************************************************************************************************
             Select Case True
                 Case MySender Is RBDataBarsNone
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.DataBarRemove, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.DataBarRemove, Me.CurrentPowerPanel.CurrentColumn)
                 Case MySender Is RBDataBarsSeries
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.DataBarAcrossSeries, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.DataBarAcrossSeries, Me.CurrentPowerPanel.CurrentColumn)
                 Case MySender Is RBDataBarsSet
-                    DoPivotTableOperation(Me.CurrentPivotTable, PivotTableOperations.DataBarEntireSet, Me.CurrentPowerPanel.CurrentColumn)
+                    DoPivotTableOperation(Me.PivotTable, PivotTableOperations.DataBarEntireSet, Me.CurrentPowerPanel.CurrentColumn)
             End Select
 
             '/**************************************************************************************************************************
@@ -236,7 +236,7 @@ Partial Public Class PowerWindow
                     mvarBar.HiColor = RCBDataBarsFillColor.Color
             End Select
 
-            myTable = CType(Me.CurrentPivotTable, Cydalio.Win.OLAP.PivotTable)
+            myTable = CType(Me.PivotTable, Cydalio.Win.OLAP.PivotTable)
             ' Formats are recalculated before Refresh so the repaint uses the new colours, not
             ' the old ones.
             myTable.RecalculateConditionalFormats()

@@ -62,8 +62,8 @@ Partial Public Class PowerWindow
         ' Select Case True runs only the first true case, so a current pivot table with measures
         ' takes precedence and the segmentation control's measures are then ignored.
         Select Case True
-            Case CurrentPivotTable IsNot Nothing AndAlso CurrentPivotTable.Measures IsNot Nothing
-                For Each MyMeasure As PivotMeasure In CurrentPivotTable.Measures
+            Case Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.Measures IsNot Nothing
+                For Each MyMeasure As PivotMeasure In Me.PivotTable.Measures
                     If MyMeasure.IsSegmentation Then MySegmentationMeasures.Add(MyMeasure)
                 Next
             Case CurrentSegmentationControl IsNot Nothing AndAlso CurrentSegmentationControl.Measures IsNot Nothing

@@ -8,7 +8,7 @@ Partial Public Class PowerWindow
     ''' <summary>
     ''' Builds each snapshot ribbon group only while it is still empty, so repeated calls reuse
     ''' the existing controls. Every call then syncs the toggle state, group visibility, colour
-    ''' pickers and status icons from CurrentPivotTable.SnapshotSettings.
+    ''' pickers and status icons from Me.PivotTable.SnapshotSettings.
     ''' </summary>
     Private Sub InitialiseSnapshotMenus()
 
@@ -368,9 +368,9 @@ Partial Public Class PowerWindow
             ' the whole block because the group is no longer empty, so the list keeps the
             ' measures of the table that was current at that moment. With no table or no data
             ' it stays empty.
-            If Me.CurrentPivotTable IsNot Nothing AndAlso Me.CurrentPivotTable.Data IsNot Nothing Then
+            If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.Data IsNot Nothing Then
 
-                oList = Me.CurrentPivotTable.Data.Measures
+                oList = Me.PivotTable.Data.Measures
 
                 If oList IsNot Nothing AndAlso oList.Count > 0 Then
 
@@ -412,14 +412,14 @@ Partial Public Class PowerWindow
         Me.RTBNone.Pressed = False
         Me.RTBIcons.Pressed = False
 
-        If Me.CurrentPivotTable Is Nothing Then
+        If Me.PivotTable Is Nothing Then
             mvarSnapshotChanged = False
             Exit Sub
         End If
 
         ' At most one toggle ends up pressed. A SetterType outside these three cases leaves
         ' all three unpressed, and then every snapshot group stays hidden.
-        Select Case Me.CurrentPivotTable.SnapshotSettings.SetterType
+        Select Case Me.PivotTable.SnapshotSettings.SetterType
             Case Win.OLAP.SnapShotSetterType.None
                 Me.RTBNone.Pressed = True
             Case Win.OLAP.SnapShotSetterType.Simple
@@ -465,20 +465,20 @@ Partial Public Class PowerWindow
 
             Select Case enumSimpleView
                 Case Win.OLAP.SnapshotSimpleColors.Positive
-                    Me.RCBSimpleForeColor.Color = Me.CurrentPivotTable.SnapshotSettings.PositiveForeColor
-                    Me.RCBSimpleBackColor.Color = Me.CurrentPivotTable.SnapshotSettings.PositiveBackColor
+                    Me.RCBSimpleForeColor.Color = Me.PivotTable.SnapshotSettings.PositiveForeColor
+                    Me.RCBSimpleBackColor.Color = Me.PivotTable.SnapshotSettings.PositiveBackColor
                 Case Win.OLAP.SnapshotSimpleColors.Negative
-                    Me.RCBSimpleForeColor.Color = Me.CurrentPivotTable.SnapshotSettings.NegativeForeColor
-                    Me.RCBSimpleBackColor.Color = Me.CurrentPivotTable.SnapshotSettings.NegativeBackColor
+                    Me.RCBSimpleForeColor.Color = Me.PivotTable.SnapshotSettings.NegativeForeColor
+                    Me.RCBSimpleBackColor.Color = Me.PivotTable.SnapshotSettings.NegativeBackColor
                 Case Win.OLAP.SnapshotSimpleColors.NoChange
-                    Me.RCBSimpleForeColor.Color = Me.CurrentPivotTable.SnapshotSettings.NoChangeForeColor
-                    Me.RCBSimpleBackColor.Color = Me.CurrentPivotTable.SnapshotSettings.NoChangeBackColor
+                    Me.RCBSimpleForeColor.Color = Me.PivotTable.SnapshotSettings.NoChangeForeColor
+                    Me.RCBSimpleBackColor.Color = Me.PivotTable.SnapshotSettings.NoChangeBackColor
             End Select
 
             ' The settings are applied before Refresh so the redraw shows them.
-            If Me.CurrentPivotTable IsNot Nothing Then
-                Me.CurrentPivotTable.ApplySnapshot()
-                Me.CurrentPivotTable.Refresh()
+            If Me.PivotTable IsNot Nothing Then
+                Me.PivotTable.ApplySnapshot()
+                Me.PivotTable.Refresh()
             End If
 
         End If
@@ -551,9 +551,9 @@ Partial Public Class PowerWindow
                     Me.RTBIconUp.SmallImage = Me.ImageList16.Images(146)
             End Select
 
-            If Me.CurrentPivotTable IsNot Nothing Then
-                Me.CurrentPivotTable.ApplySnapshot()
-                Me.CurrentPivotTable.Refresh()
+            If Me.PivotTable IsNot Nothing Then
+                Me.PivotTable.ApplySnapshot()
+                Me.PivotTable.Refresh()
             End If
 
         End If

@@ -12,8 +12,8 @@ Partial Class PowerWindow
     ''' </summary>
     Private Sub OnSegmentationSelectedMeasure(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Select Case True
-            Case Me.CurrentPivotTable IsNot Nothing
-                Dim _PivotTable As Win.OLAP.PivotTable = CType(Me.CurrentPivotTable, Win.OLAP.PivotTable)
+            Case Me.PivotTable IsNot Nothing
+                Dim _PivotTable As Win.OLAP.PivotTable = CType(Me.PivotTable, Win.OLAP.PivotTable)
                 If (_PivotTable Is Nothing) Then Exit Sub
                 If (_PivotTable.Measures Is Nothing) Then Exit Sub
                 If _PivotTable.Measures.Count <= 0 Then Exit Sub
