@@ -1710,6 +1710,17 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Public Sub [Select](row As Integer, col As Integer, rowSel As Integer, colSel As Integer)
+            Select Case SelectionMode
+                Case SelectionModeEnum.Row, SelectionModeEnum.RowRange, SelectionModeEnum.ListBox
+                    ' whole rows: the selection spans every scrollable column
+                    If row >= 0 AndAlso Cols.Count > Cols.Fixed Then colSel = Cols.Count - 1 : If col < Cols.Fixed Then col = Cols.Fixed
+                    If SelectionMode = SelectionModeEnum.Row Then rowSel = row
+                Case SelectionModeEnum.Column, SelectionModeEnum.ColumnRange
+                    If col >= 0 AndAlso Rows.Count > Rows.Fixed Then rowSel = Rows.Count - 1 : If row < Rows.Fixed Then row = Rows.Fixed
+                    If SelectionMode = SelectionModeEnum.Column Then colSel = col
+                Case SelectionModeEnum.Cell
+                    rowSel = row : colSel = col
+            End Select
             Dim oldRange = Selection
             Dim newRange As New CellRange(Me, row, col, rowSel, colSel)
             Dim cellChanges = row <> mRow OrElse col <> mCol
