@@ -529,7 +529,7 @@ Namespace C1.Win.C1InputPanel
         End Property
     End Class
 
-    ''' <summary>Radio buttons of one panel form one group, as in the original layout.</summary>
+    ''' <summary>The radio buttons of one panel share it, so they form one group.</summary>
     Public Class InputRadioButton
         Inherits InputComponent
         Public Event CheckedChanged As EventHandler
@@ -550,7 +550,6 @@ Namespace C1.Win.C1InputPanel
                 Box.Checked = value
             End Set
         End Property
-        Public Property GroupName As String
     End Class
 
     Public Class InputButton
