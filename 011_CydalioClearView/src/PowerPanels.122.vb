@@ -50,6 +50,15 @@ Partial Public Class PowerPanels
         Catch ex As System.Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Opens a report of the repository: its text is written to a .Cydalio file in the temporary
+    ''' folder, which then opens like a file named on the command line.
+    ''' </summary>
+    Friend Sub OpenReport(ByVal MyReport As Global.PowerPanels.Repositories.Report)
+        Dim MyFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), MyReport.ObjectName & ".Cydalio")
+        System.IO.File.WriteAllText(MyFile, MyReport.Command, System.Text.Encoding.Unicode)
+        Me.ExternalCall(New String() {MyFile})
+    End Sub
     Private Sub OnMeDragDrop(ByVal MySender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         Dim MyObject(0) As String
         Dim MyUIsValid As Boolean

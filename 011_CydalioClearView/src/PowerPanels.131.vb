@@ -170,11 +170,11 @@ Partial Public Class PowerPanels
 #Region "Analysis Buttons Code Region"
 
   Private Sub OnRBNewAnalysisSegmentation(ByVal MySender As Object, ByVal e As EventArgs)
-    Me.MainForm.CreateMDX_DistributionAnalysis()
+    Me.SolutionSource.CreateSegmentationAnalysis()
   End Sub
 
   Private Sub OnRBNewAnalysisRank(ByVal MySender As Object, ByVal e As EventArgs)
-    Me.MainForm.CreateMDX_RankTrendAnalysis()
+    Me.SolutionSource.CreateRankAnalysis()
   End Sub
 
 #End Region
@@ -182,11 +182,11 @@ Partial Public Class PowerPanels
 #Region "New Report Button Actions"
 
   Private Sub OnRBNewReportOlap(ByVal MySender As Object, ByVal e As EventArgs)
-    Me.MainForm.CreateMDX_PivotTable()
+    Me.SolutionSource.CreateOlapQuery()
   End Sub
 
   Private Sub OnRBNewReportMDXEditor(ByVal MySender As Object, ByVal e As EventArgs)
-    Me.MainForm.CreateMDX_Editor()
+    Me.SolutionSource.CreateOlapEditor()
   End Sub
 
 #End Region
@@ -194,12 +194,12 @@ Partial Public Class PowerPanels
 #Region "Solution Buttons Code"
 
   Friend Sub OnRBNewSolution(ByVal MySender As Object, ByVal e As EventArgs)
-    ' Nothing is passed as the sender, so the MainForm handler must not rely on it.
-    Me.MainForm.oxItmNewSLN1_Click(Nothing, EventArgs.Empty)
+    ' Nothing is passed as the sender, so the solution explorer's handler must not rely on it.
+    Me.SolutionSource.OnMenuAddNewSolution(Nothing, EventArgs.Empty)
   End Sub
 
   Friend Sub OnRBOpenSolution(ByVal MySender As Object, ByVal e As EventArgs)
-    Me.MainForm.oxItmOpenSLN1_Click(Nothing, EventArgs.Empty)
+    Me.SolutionSource.OnMenuAddExistingSolution(Nothing, EventArgs.Empty)
   End Sub
 
 #End Region

@@ -176,7 +176,7 @@ Partial Public Class PowerPanels
         mvarReportGroup = Nothing
 
         'Connecting to the general repository
-        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.RepositoryManager.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList, Me.DefaultIcons)
+        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList, Me.DefaultIcons)
         ' The dialog is disposed in Finally, even if ShowDialog throws.
         Try
             'Selecting the report group

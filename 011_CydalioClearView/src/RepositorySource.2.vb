@@ -15,7 +15,7 @@ Partial Public Class RepositorySource
         BorderStyle = BorderStyle.None
         Me.AllowDrop = False
         Font = New Font("Trebuchet MS", 8, FontStyle.Regular, GraphicsUnit.Point)
-        ' Index into ViewRibbon.ImageList, which InitialiseControlState assigns below, so it must
+        ' Index into Caller.ImageList16, which InitialiseControlState assigns below, so it must
         ' stay valid for that list.
         ImageIndex = 18
         Me.LabelEdit = False
@@ -33,7 +33,7 @@ Partial Public Class RepositorySource
     Private Sub InitialiseControlState()
         ' ImageIndex 18 and Images(7) both index into this shared list, so it must hold at least
         ' 19 images.
-        Me.ImageList = ViewRibbon.ImageList
+        Me.ImageList = Caller.ImageList16
         ' Starts from an empty tree so each repository appears only once per initialisation.
         Me.Nodes.Clear()
 
@@ -77,18 +77,18 @@ Partial Public Class RepositorySource
         Me.mnuExecute.Text = "Execute"
         Me.mnuRenameReportGroup.Text = "Rename"
         Me.MenuItem1.Text = "Delete"
-        Me.MenuItem1.Image = ViewRibbon.ImageList.Images(7)
+        Me.MenuItem1.Image = Caller.ImageList16.Images(7)
         Me.mnuSettings.Text = "Settings..."
         Me.MenuItem5.Text = "Share with..."
 
         ' With no registered repositories the menu is still built and the tree stays empty.
-        Dim hasRepositories As Boolean = ViewRibbon.RepositoryManager.Repositories.Count > 0
+        Dim hasRepositories As Boolean = Caller.SolutionClient.PowerPanelsRepositories.Count > 0
         If Not hasRepositories Then
             Return
         End If
 
         ' Nodes follow the order of the manager's collection.
-        For Each repository As PowerPanelsRepository In ViewRibbon.RepositoryManager.Repositories
+        For Each repository As PowerPanelsRepository In Caller.SolutionClient.PowerPanelsRepositories
             AddServer(repository)
         Next
     End Sub
@@ -97,7 +97,7 @@ Partial Public Class RepositorySource
     ''' Colours change only when this is called; schemas not listed keep the current colours.
     ''' </summary>
     Friend Sub AdjustColorSchema()
-        Select Case ViewRibbon.ColorSchema
+        Select Case Caller.ColorSchema
             Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Blue
                 Me.BackColor = ColorLib.ViewBlueBackColor
                 Me.ForeColor = ColorLib.ViewBlueForeColor

@@ -145,8 +145,8 @@ Partial Public Class RepositorySource
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag.GetType() IsNot GetType(Report) Then Exit Sub
 
-        ' The top-level form must be a ClearView, or DirectCast throws.
-        DirectCast(Me.TopLevelControl.FindForm, ClearView).OpenReport(CType(Me.SelectedNode.Tag, Report))
+        ' The top-level form must be the main window, or DirectCast throws.
+        DirectCast(Me.TopLevelControl.FindForm, PowerPanels).OpenReport(CType(Me.SelectedNode.Tag, Report))
 
     End Sub
 
