@@ -35,9 +35,9 @@ Partial Public Class PowerPanels
         Get
             Dim bHandled As Boolean
 
-            bHandled = Not (ActivePivotTable Is Nothing)
+            bHandled = Not (Me.PivotTable Is Nothing)
             If bHandled Then
-                Return CType(ActivePivotTable, Cydalio.Win.OLAP.ISparklineInfo)
+                Return CType(Me.PivotTable, Cydalio.Win.OLAP.ISparklineInfo)
             Else
                 bHandled = Not (ActiveDAXTable Is Nothing)
                 If bHandled Then
@@ -67,7 +67,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        bHandled = (ActivePivotTable Is Nothing)
+        bHandled = (Me.PivotTable Is Nothing)
         If bHandled Then
             Exit Sub
         End If
@@ -104,14 +104,14 @@ Partial Public Class PowerPanels
         Select Case myItem
             Case 0
                 ' Fore and back colours are always saved together from the two pickers.
-                ActivePivotTable.Snapshot.NormalForeColor = RCBSimpleForeColor.Color
-                ActivePivotTable.Snapshot.NormalBackColor = RCBSimpleBackColor.Color
+                Me.PivotTable.Snapshot.NormalForeColor = RCBSimpleForeColor.Color
+                Me.PivotTable.Snapshot.NormalBackColor = RCBSimpleBackColor.Color
             Case 1
-                ActivePivotTable.Snapshot.AccessibleForeColor = RCBSimpleForeColor.Color
-                ActivePivotTable.Snapshot.AccessibleBackColor = RCBSimpleBackColor.Color
+                Me.PivotTable.Snapshot.AccessibleForeColor = RCBSimpleForeColor.Color
+                Me.PivotTable.Snapshot.AccessibleBackColor = RCBSimpleBackColor.Color
             Case 2
-                ActivePivotTable.Snapshot.SimpleForeColor = RCBSimpleForeColor.Color
-                ActivePivotTable.Snapshot.SimpleBackColor = RCBSimpleBackColor.Color
+                Me.PivotTable.Snapshot.SimpleForeColor = RCBSimpleForeColor.Color
+                Me.PivotTable.Snapshot.SimpleBackColor = RCBSimpleBackColor.Color
         End Select
         mvarSnapshotChanged = False
     End Sub
@@ -132,7 +132,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        bHandled = (ActivePivotTable Is Nothing)
+        bHandled = (Me.PivotTable Is Nothing)
         If bHandled Then
             Exit Sub
         End If
@@ -155,7 +155,7 @@ Partial Public Class PowerPanels
         If bHandled Then
             ' Only the pivot table changes here and no ribbon control is written, so the guard
             ' flag is not needed.
-            ActivePivotTable.SnapshotView = CType(myRibbonButton.Tag, SnapshotViews)
+            Me.PivotTable.SnapshotView = CType(myRibbonButton.Tag, SnapshotViews)
         Else
             bHandled = (myRibbonButton.Tag.GetType Is GetType(SnapshotSimpleColors))
             If bHandled Then
@@ -166,14 +166,14 @@ Partial Public Class PowerPanels
                 myItem = mySnapshotSimpleColors
                 Select Case myItem
                     Case 0
-                        RCBSimpleForeColor.Color = ActivePivotTable.Snapshot.NormalForeColor
-                        RCBSimpleBackColor.Color = ActivePivotTable.Snapshot.NormalBackColor
+                        RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.NormalForeColor
+                        RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.NormalBackColor
                     Case 1
-                        RCBSimpleForeColor.Color = ActivePivotTable.Snapshot.AccessibleForeColor
-                        RCBSimpleBackColor.Color = ActivePivotTable.Snapshot.AccessibleBackColor
+                        RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.AccessibleForeColor
+                        RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.AccessibleBackColor
                     Case 2
-                        RCBSimpleForeColor.Color = ActivePivotTable.Snapshot.SimpleForeColor
-                        RCBSimpleBackColor.Color = ActivePivotTable.Snapshot.SimpleBackColor
+                        RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.SimpleForeColor
+                        RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.SimpleBackColor
                 End Select
                 mvarSnapshotChanged = False
             Else
@@ -225,7 +225,7 @@ Partial Public Class PowerPanels
                     End Select
                     ' The set is stored on the pivot table even when its value matched no case
                     ' above. In that case the buttons keep their previous images.
-                    ActivePivotTable.Snapshot.SimpleIcons = mySnapshotSimpleIcons
+                    Me.PivotTable.Snapshot.SimpleIcons = mySnapshotSimpleIcons
                     mvarSnapshotChanged = False
                 End If
             End If
@@ -247,7 +247,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        bHandled = (ActivePivotTable Is Nothing)
+        bHandled = (Me.PivotTable Is Nothing)
         If bHandled Then
             Exit Sub
         End If

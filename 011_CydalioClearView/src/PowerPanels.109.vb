@@ -109,8 +109,8 @@ Partial Public Class PowerPanels
         Get
             If Me.ActivePivotTableControl IsNot Nothing Then
                 Return CType(Me.ActivePivotTableControl, Cydalio.Win.OLAP.IPivotTableStyle)
-            ElseIf Me.ActivePivotTable IsNot Nothing Then
-                Return CType(Me.ActivePivotTable, Cydalio.Win.OLAP.IPivotTableStyle)
+            ElseIf Me.PivotTable IsNot Nothing Then
+                Return CType(Me.PivotTable, Cydalio.Win.OLAP.IPivotTableStyle)
             Else
                 Return Nothing
             End If
@@ -121,8 +121,8 @@ Partial Public Class PowerPanels
         Get
             If Me.ActivePivotTableControl IsNot Nothing Then
                 Return CType(Me.ActivePivotTableControl, Cydalio.Olap.Data.IPivotStyle)
-            ElseIf Me.ActivePivotTable IsNot Nothing Then
-                Return CType(Me.ActivePivotTable, Cydalio.Olap.Data.IPivotStyle)
+            ElseIf Me.PivotTable IsNot Nothing Then
+                Return CType(Me.PivotTable, Cydalio.Olap.Data.IPivotStyle)
             Else
                 Return Nothing
             End If

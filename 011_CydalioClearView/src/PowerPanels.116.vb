@@ -50,7 +50,7 @@ Partial Public Class PowerPanels
 
             Me.Ribbon356Help.Visible = True
 
-            mFeaturesTimeTrail = GetKeyActivationData()
+            mFeaturesTimeTrail = ModuleMain.KeyActivationData
 
             ' With no key data the caption keeps whatever text it already had.
             If mFeaturesTimeTrail IsNot Nothing Then
@@ -100,7 +100,7 @@ Partial Public Class PowerPanels
 
             Me.Ribbon356Help.Visible = True
 
-            mFeaturesTimeTrail = GetKeyActivationData()
+            mFeaturesTimeTrail = ModuleMain.KeyActivationData
 
             ' The days-left caption is refreshed here the same way as in PrepareLicenceMenus.
             If mFeaturesTimeTrail IsNot Nothing Then
@@ -142,8 +142,8 @@ Partial Public Class PowerPanels
 
             Me.SolutionsNE.Controls.Add(Me.SolutionsSource)
 
-            Me.SolutionsNE.Button.Image = Me.LargeImageList.Images(23)
-            Me.SolutionsNE.Button.SmallImage = Me.SmallImageList.Images(23)
+            Me.SolutionsNE.Button.Image = Me.ImageList32.Images(23)
+            Me.SolutionsNE.Button.SmallImage = Me.ImageList16.Images(23)
             Me.SolutionsNE.Button.Text = CaptionSolutions
             Me.SolutionsNE.Button.ToolTipText = CaptionSolutions
 
@@ -159,8 +159,8 @@ Partial Public Class PowerPanels
 
             Me.ReportServersNE.Controls.Add(Me.ReportServersSource)
 
-            Me.ReportServersNE.Button.Image = Me.LargeImageList.Images(6)
-            Me.ReportServersNE.Button.SmallImage = Me.SmallImageList.Images(107)
+            Me.ReportServersNE.Button.Image = Me.ImageList32.Images(6)
+            Me.ReportServersNE.Button.SmallImage = Me.ImageList16.Images(107)
             Me.ReportServersNE.Button.Text = CaptionReportServers
             Me.ReportServersNE.Button.ToolTipText = CaptionReportServers
 
@@ -176,8 +176,8 @@ Partial Public Class PowerPanels
 
             Me.RepositoriesNE.Controls.Add(Me.RepositoriesSource)
 
-            Me.RepositoriesNE.Button.Image = Me.LargeImageList.Images(25)
-            Me.RepositoriesNE.Button.SmallImage = Me.SmallImageList.Images(1)
+            Me.RepositoriesNE.Button.Image = Me.ImageList32.Images(25)
+            Me.RepositoriesNE.Button.SmallImage = Me.ImageList16.Images(1)
             Me.RepositoriesNE.Button.Text = CaptionRepositories
             Me.RepositoriesNE.Button.ToolTipText = CaptionRepositories
 

@@ -133,9 +133,9 @@ Partial Public Class PowerPanels
     Private Sub PrepareToolTipImages()
 #Enable Warning IDE1006 ' Naming Styles
         ' Clearing first keeps a single "CubeConnected" entry however often this runs. Index 35
-        ' must exist in LargeImageList, or the lookup throws.
+        ' must exist in ImageList32, or the lookup throws.
         Me.RibbonControl.ToolTipSettings.Images.Clear()
-        Me.RibbonControl.ToolTipSettings.Images.Add(New C1.Win.C1Ribbon.ImageEntry("CubeConnected", CType(Me.LargeImageList.Images(35), System.Drawing.Image)))
+        Me.RibbonControl.ToolTipSettings.Images.Add(New C1.Win.C1Ribbon.ImageEntry("CubeConnected", CType(Me.ImageList32.Images(35), System.Drawing.Image)))
     End Sub
 
 #Disable Warning IDE1006 ' Naming Styles

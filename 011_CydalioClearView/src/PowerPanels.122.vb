@@ -272,13 +272,13 @@ ExitProcess:
 #Region "Properties"
     Public ReadOnly Property SolutionSource() As SolutionSource Implements IPowerPanel.SolutionSource
         Get
-            Return CType(Me.mySolutionSource, SolutionSource)
+            Return CType(Me.SolutionsSource, SolutionSource)
         End Get
     End Property
     Public ReadOnly Property SolutionClient As SolutionClient Implements IPowerPanel.SolutionClient
         Get
-            ' No null check here, unlike Solution. Callers need mySolutionSource to be set.
-            Return CType(Me.mySolutionSource.SolutionClient, Cydalio.Solutions.SolutionClient)
+            ' No null check here, unlike Solution. Callers need SolutionsSource to be set.
+            Return CType(Me.SolutionsSource.SolutionClient, Cydalio.Solutions.SolutionClient)
         End Get
     End Property
     Public ReadOnly Property Solution As Solutions.Solution Implements IPowerPanel.Solution

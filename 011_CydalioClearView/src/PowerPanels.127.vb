@@ -129,7 +129,7 @@ Partial Public Class PowerPanels
         Dim bReturn As Boolean
 
         ' The active table must be a PivotTable or Nothing, otherwise the cast throws.
-        pvt = DirectCast(Me.ActivePivotTable, PivotTable)
+        pvt = DirectCast(Me.PivotTable, PivotTable)
         oQuery = Nothing
         bReturn = pvt IsNot Nothing
         If bReturn = True Then oQuery = pvt

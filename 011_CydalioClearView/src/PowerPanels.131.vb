@@ -235,7 +235,7 @@ Partial Public Class PowerPanels
 #Region "Kpi Browsing"
 
   Friend Sub BrowseKPIs() Implements IPowerPanel.BrowseKPIs
-    Dim myPivot As Cydalio.Win.OLAP.PivotTable = Me.ActivePivotTable
+    Dim myPivot As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
     ' PivotID is required because the cube and the data source below are both read from it.
     Dim IsValid As Boolean = myPivot IsNot Nothing AndAlso myPivot.PivotID IsNot Nothing
 

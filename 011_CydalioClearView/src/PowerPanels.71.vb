@@ -63,13 +63,13 @@ Partial Public Class PowerPanels
                 ' The first true case wins, so a measures dimension gets the measures image
                 ' even if it is also flagged as time or geography.
                 Case myReportFilter.Dimension.IsMeasures
-                    MenuDropDown.LargeImage = Me.LargeImageList.Images(54)
+                    MenuDropDown.LargeImage = Me.ImageList32.Images(54)
                 Case myReportFilter.Dimension.IsTime
-                    MenuDropDown.LargeImage = Me.LargeImageList.Images(51)
+                    MenuDropDown.LargeImage = Me.ImageList32.Images(51)
                 Case myReportFilter.Dimension.IsGeography
-                    MenuDropDown.LargeImage = Me.LargeImageList.Images(52)
+                    MenuDropDown.LargeImage = Me.ImageList32.Images(52)
                 Case Else
-                    MenuDropDown.LargeImage = Me.LargeImageList.Images(53)
+                    MenuDropDown.LargeImage = Me.ImageList32.Images(53)
             End Select
             '//
             MenuDropDown.ToolTip = Replace(ColumnHeaderTooltipCaption, "@Caption", myReportFilter.Caption)
@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
                 MenuDropDown.Text = FilterCaption.Substring(0, Math.Min(20, FilterCaption.Length)) & "..."
             End If
             '//
-            MenuButton.SmallImage = Me.SmallImageList.Images(45)
+            MenuButton.SmallImage = Me.ImageList16.Images(45)
             ' Clicking the split button itself and its "Organize" item both go to the same
             ' handler.
             AddHandler MenuDropDown.Click, AddressOf OnMenuReplaceReportFilter
@@ -100,7 +100,7 @@ Partial Public Class PowerPanels
             ' The handlers read the filter back from Tag.
             MenuButton.Tag = myReportFilter
             '//
-            MenuRemoveButton.SmallImage = Me.SmallImageList.Images(7)
+            MenuRemoveButton.SmallImage = Me.ImageList16.Images(7)
             AddHandler MenuRemoveButton.Click, AddressOf OnMenuRemoveReportFilter
             MenuRemoveButton.Text = "Remove"
             MenuRemoveButton.ToolTip = "Remove"

@@ -119,13 +119,13 @@ Partial Public Class PowerPanels
         ' measures image. Reordering these cases changes the icon for such hierarchies.
         Select Case True
             Case MyPivotHierarchy.Hierarchy.IsMeasures
-                NewRibbonSplitButton.LargeImage = Me.LargeImageList.Images(54)
+                NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(54)
             Case MyPivotHierarchy.Hierarchy.IsTime
-                NewRibbonSplitButton.LargeImage = Me.LargeImageList.Images(51)
+                NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(51)
             Case MyPivotHierarchy.Hierarchy.IsParentChild
-                NewRibbonSplitButton.LargeImage = Me.LargeImageList.Images(52)
+                NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(52)
             Case Else
-                NewRibbonSplitButton.LargeImage = Me.LargeImageList.Images(53)
+                NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(53)
         End Select
 
         ' The caption falls back first to Name, then to the unnamed resource text. Both the button
@@ -198,7 +198,7 @@ Partial Public Class PowerPanels
         End If
 
         NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionOrganizeLabel))
-        OrganizeCVHierarchyRibbonButton.SmallImage = Me.SmallImageList.Images(45)
+        OrganizeCVHierarchyRibbonButton.SmallImage = Me.ImageList16.Images(45)
         AddHandler OrganizeCVHierarchyRibbonButton.Click, AddressOf OnMenuOrganizeHierarchy
         If MyPivotHierarchy.Hierarchy.IsMeasures Then
             OrganizeCVHierarchyRibbonButton.Text = ResourcesControl.DimensionOrganizeMeasuresMenu & "..."
@@ -218,11 +218,11 @@ Partial Public Class PowerPanels
         CalcMemEditMenu = New RibbonMenu
         CalcMemRemMenu = New RibbonMenu
         If MyPivotHierarchy.Hierarchy.IsMeasures Then
-            CalcMemLabel.SmallImage = Me.SmallImageList.Images(78)
+            CalcMemLabel.SmallImage = Me.ImageList16.Images(78)
             CalcMemLabel.Text = ResourcesControl.DimensionCalcMeasureLabel
             NewCVCalculatedMemberRibbonButton.Text = ResourcesControl.DimensionNewMenu & "..."
         Else
-            CalcMemLabel.SmallImage = Me.SmallImageList.Images(84)
+            CalcMemLabel.SmallImage = Me.ImageList16.Images(84)
             CalcMemLabel.Text = ResourcesControl.DimensionCalcMemberLabel
             NewCVCalculatedMemberRibbonButton.Text = ResourcesControl.DimensionNewMenu & "..."
         End If
@@ -378,11 +378,11 @@ Partial Public Class PowerPanels
             Case PivotAxisIndex.Columns
                 ColumnMenuRemoveCVHierarchy = New CVRibbonButton
                 ColumnMenuIsolateCVHierarchy = New CVRibbonButton
-                ColumnMenuRemoveCVHierarchy.SmallImage = Me.SmallImageList.Images(7)
+                ColumnMenuRemoveCVHierarchy.SmallImage = Me.ImageList16.Images(7)
                 AddHandler ColumnMenuRemoveCVHierarchy.Click, AddressOf OnMenuRemoveHierarchy
                 ColumnMenuRemoveCVHierarchy.Text = ResourcesControl.DimensionRemoveMenu
                 ColumnMenuRemoveCVHierarchy.Tag = MyPivotHierarchy.Hierarchy
-                ColumnMenuIsolateCVHierarchy.SmallImage = Me.SmallImageList.Images(53)
+                ColumnMenuIsolateCVHierarchy.SmallImage = Me.ImageList16.Images(53)
                 AddHandler ColumnMenuIsolateCVHierarchy.Click, AddressOf OnMenuIsolateHierarchy
                 ColumnMenuIsolateCVHierarchy.Text = ResourcesControl.DimensionIsolateCVHierarchyMenu
                 ColumnMenuIsolateCVHierarchy.Tag = MyPivotHierarchy.Hierarchy
@@ -390,14 +390,14 @@ Partial Public Class PowerPanels
                 NewRibbonSplitButton.Items.Add(ColumnMenuIsolateCVHierarchy)
             Case PivotAxisIndex.Rows
                 RowMenuRemoveCVHierarchy = New CVRibbonButton
-                RowMenuRemoveCVHierarchy.SmallImage = Me.SmallImageList.Images(7)
+                RowMenuRemoveCVHierarchy.SmallImage = Me.ImageList16.Images(7)
                 AddHandler RowMenuRemoveCVHierarchy.Click, AddressOf OnMenuRemoveHierarchy
                 RowMenuRemoveCVHierarchy.Text = ResourcesControl.DimensionRemoveMenu
                 RowMenuRemoveCVHierarchy.Tag = MyPivotHierarchy.Hierarchy
                 NewRibbonSplitButton.Items.Add(RowMenuRemoveCVHierarchy)
                 If MyCount > 1 Then
                     RowMenuIsolateCVHierarchy = New CVRibbonButton
-                    RowMenuIsolateCVHierarchy.SmallImage = Me.SmallImageList.Images(53)
+                    RowMenuIsolateCVHierarchy.SmallImage = Me.ImageList16.Images(53)
                     AddHandler RowMenuIsolateCVHierarchy.Click, AddressOf OnMenuIsolateHierarchy
                     RowMenuIsolateCVHierarchy.Text = ResourcesControl.DimensionIsolateCVHierarchyMenu
                     RowMenuIsolateCVHierarchy.Tag = MyPivotHierarchy.Hierarchy

@@ -17,7 +17,7 @@ Partial Public Class PowerPanels
             RSBSegSelectedMeasure = New C1.Win.C1Ribbon.RibbonSplitButton()
             ' Icons are taken from the shared image lists by position, so reordering those lists
             ' changes these icons. An index past the end of a list throws.
-            RSBSegSelectedMeasure.SmallImage = SmallImageList.Images(54)
+            RSBSegSelectedMeasure.SmallImage = Me.ImageList16.Images(54)
             RSBSegSelectedMeasure.Text = "(none)"
             RSBSegSelectedMeasure.Name = "RSBSegmentation3Selected"
             RGSegmentationMeasure.Items.Add(RSBSegSelectedMeasure)
@@ -30,17 +30,17 @@ Partial Public Class PowerPanels
 
             RTBSegTypeSimple.Visible = False
             RTBSegTypeSimple.Name = "RTBSegmentation3TypeSimple"
-            RTBSegTypeSimple.SmallImage = SmallImageList.Images(8)
+            RTBSegTypeSimple.SmallImage = Me.ImageList16.Images(8)
             RTBSegTypeSimple.Text = My.Resources.SegTypeSimple
 
             RTBSegTypeContribution.Visible = False
             RTBSegTypeContribution.Name = "RTBSegmentation3TypeContribution"
             RTBSegTypeContribution.Text = My.Resources.SegTypeContribution
-            RTBSegTypeContribution.SmallImage = SmallImageList.Images(10)
+            RTBSegTypeContribution.SmallImage = Me.ImageList16.Images(10)
 
             RTBSegTypeMembers.Visible = False
             RTBSegTypeMembers.Name = "RTBSegmentation3TypeMembers"
-            RTBSegTypeMembers.SmallImage = SmallImageList.Images(9)
+            RTBSegTypeMembers.SmallImage = Me.ImageList16.Images(9)
             RTBSegTypeMembers.Text = My.Resources.SegTypeMembers
 
             ' The type toggles are added in this order: simple, contribution, members. That order
@@ -57,24 +57,24 @@ Partial Public Class PowerPanels
             RBSegViewSimulationSource.Visible = False
             RBSegViewSimulationSource.Name = "RBSegmentation3ViewSimulationSource"
             RBSegViewSimulationSource.Text = My.Resources.SegViewSimulationSource
-            RBSegViewSimulationSource.SmallImage = SmallImageList.Images(7)
+            RBSegViewSimulationSource.SmallImage = Me.ImageList16.Images(7)
 
             RBSegViewDefault.Visible = False
             RBSegViewDefault.Name = "RBSegmentation3ViewDefault"
             RBSegViewDefault.Text = My.Resources.SegViewDefault
             ' The three view buttons use large images, while the simulation source button uses a
             ' small one.
-            RBSegViewDefault.LargeImage = LargeImageList.Images(103)
+            RBSegViewDefault.LargeImage = Me.ImageList32.Images(103)
 
             RBSegViewContribution.Visible = False
             RBSegViewContribution.Name = "RBSegmentation3ViewContribution"
             RBSegViewContribution.Text = My.Resources.SegViewContribution
-            RBSegViewContribution.LargeImage = LargeImageList.Images(105)
+            RBSegViewContribution.LargeImage = Me.ImageList32.Images(105)
 
             RBSegViewMembers.Visible = False
             RBSegViewMembers.Name = "RBSegmentationViewMembers3"
             RBSegViewMembers.Text = My.Resources.SegViewMembers
-            RBSegViewMembers.LargeImage = LargeImageList.Images(104)
+            RBSegViewMembers.LargeImage = Me.ImageList32.Images(104)
 
             ' The simulation source button comes first and is set apart by a separator from the
             ' three view buttons. A second separator divides those from the segment toolbar.

@@ -217,7 +217,7 @@ Partial Public Class PowerPanels
 
                     MyMenu = New RibbonMenu()
                     MyMenu.Text = MyText
-                    MyMenu.SmallImage = SmallImageList.Images(77)
+                    MyMenu.SmallImage = Me.ImageList16.Images(77)
 
                     MyButton = New RibbonButton(My.Resources.EditSegmentation)
                     ' The measure rides on each button's Tag so the shared Click handlers know
@@ -227,7 +227,7 @@ Partial Public Class PowerPanels
                     MyMenu.Items.Add(MyButton)
 
                     MySubMenu = New RibbonButton(My.Resources.RemoveSegmentation)
-                    MySubMenu.SmallImage = SmallImageList.Images(7)
+                    MySubMenu.SmallImage = Me.ImageList16.Images(7)
                     MySubMenu.Tag = MySegmentationMeasure
                     AddHandler MySubMenu.Click, AddressOf Me.OnRemoveSelectedSegmentation
                     MyMenu.Items.Add(MySubMenu)

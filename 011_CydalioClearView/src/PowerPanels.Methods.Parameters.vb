@@ -23,7 +23,7 @@ Partial Public Class PowerPanels
 
     SetStatusBarMenus()
     InitialiseExplorers()
-    myPivotTable = ActivePivotTable
+    myPivotTable = Me.PivotTable
     If myPivotTable IsNot Nothing Then
       ' The parameters strip is shown only when the pivot table has parameters.
       If myPivotTable.HasParameters Then
@@ -37,7 +37,7 @@ Partial Public Class PowerPanels
   End Sub
 
   Private Sub OnMenuCreateParameter(ByVal MySender As Object, ByVal e As System.EventArgs)
-    Dim myPivotTable As PivotTable = ActivePivotTable
+    Dim myPivotTable As PivotTable = Me.PivotTable
     Dim MyCurrentReport As Solutions.IQuery = Nothing
     Dim Ok As Boolean = False
 

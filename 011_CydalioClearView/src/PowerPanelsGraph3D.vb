@@ -15,7 +15,7 @@ Partial Public Class PowerPanels
   ''' </summary>
   Private Sub OnGraph3dType(ByVal MySender As Object, ByVal e As EventArgs)
     If MySender Is Nothing Then Exit Sub
-    Dim GRP As PivotGraph3D = TryCast(Me.ActivePivotTable, PivotGraph3D)
+    Dim GRP As PivotGraph3D = TryCast(Me.PivotTable, PivotGraph3D)
     If GRP Is Nothing Then Exit Sub
     ' The three toggles are cleared before the chart is checked. A missing Chart3D or any
     ' exception therefore leaves none of them checked, rather than a stale type showing.
@@ -50,7 +50,7 @@ Partial Public Class PowerPanels
   ''' </summary>
   Private Sub OnGraph3dContour(ByVal MySender As Object, ByVal e As EventArgs)
     If MySender Is Nothing Then Exit Sub
-    Dim GRP As PivotGraph3D = TryCast(Me.ActivePivotTable, PivotGraph3D)
+    Dim GRP As PivotGraph3D = TryCast(Me.PivotTable, PivotGraph3D)
     If GRP Is Nothing Then Exit Sub
     Me.RBGraph3DIsContoured.Checked = False
     Me.RBGraph3DIsZoned.Checked = False
@@ -87,7 +87,7 @@ Partial Public Class PowerPanels
   ''' </summary>
   Private Sub OnGraph3dElevation(ByVal MySender As Object, ByVal e As EventArgs)
     If MySender Is Nothing Then Exit Sub
-    Dim GRP As PivotGraph3D = TryCast(Me.ActivePivotTable, PivotGraph3D)
+    Dim GRP As PivotGraph3D = TryCast(Me.PivotTable, PivotGraph3D)
     If GRP Is Nothing Then Exit Sub
     Me.RBGraph3DDepthCue.Checked = False
     Me.RBGraph3DDropLines.Checked = False

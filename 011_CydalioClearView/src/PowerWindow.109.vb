@@ -73,11 +73,11 @@ Partial Public Class PowerWindow
             ' skipped because they share this Try.
             Dim MyStream As IO.Stream = MyAssembly.GetManifestResourceStream("PowerPanels24.ico")
             Me.Icon = New System.Drawing.Icon(MyStream)
-            btnExecuteReport.LargeImageList = Me.LargeImageList
-            btnExecuteReport.SmallImageList = Me.SmallImageList
-            btnExecuteAnalysis.LargeImageList = Me.LargeImageList
-            btnExecuteAnalysis.SmallImageList = Me.SmallImageList
-            MyDiagnostics.SmallImageList = Me.SmallImageList
+            btnExecuteReport.LargeImageList = Me.ImageList32
+            btnExecuteReport.SmallImageList = Me.ImageList16
+            btnExecuteAnalysis.LargeImageList = Me.ImageList32
+            btnExecuteAnalysis.SmallImageList = Me.ImageList16
+            MyDiagnostics.SmallImageList = Me.ImageList16
         Catch ex As Exception
             LogError(Me, ex)
         End Try
@@ -137,7 +137,7 @@ Partial Public Class PowerWindow
             mvarExplorerTypes.MyControl = Me
             mvarExplorerTypes.MyExplorerManager = MyLocalExplorerManager
             mvarExplorerTypes.MyToolStrip = Nothing
-            mvarExplorerTypes.myImageList = SmallImageList
+            mvarExplorerTypes.myImageList = Me.ImageList16
             mvarExplorerTypes.mvarFilterType = ReportFilterTypeConstants.CurrentFilter
             mvarExplorerTypes.mvarExternalDeviceSerial = -1
             ' The form takes the scheme first, then every language owner that supports it,

@@ -94,7 +94,7 @@ Partial Public Class PowerWindow
 
                 myMenu = New C1.Win.C1Ribbon.RibbonMenu()
                 myMenu.Text = strMenuTitle
-                myMenu.SmallImage = SmallImageList.Images(77)
+                myMenu.SmallImage = Me.ImageList16.Images(77)
 
                 ExpandItem = New C1.Win.C1Ribbon.RibbonButton(Language.GetApplicationString("8502"))
                 ' The Tag tells the shared click handler which measure to edit.
@@ -103,7 +103,7 @@ Partial Public Class PowerWindow
                 myMenu.Items.Add(ExpandItem)
 
                 miDistributionRemove = New C1.Win.C1Ribbon.RibbonButton(Language.GetApplicationString("8503"))
-                miDistributionRemove.SmallImage = SmallImageList.Images(7)
+                miDistributionRemove.SmallImage = Me.ImageList16.Images(7)
                 miDistributionRemove.Tag = Item
                 AddHandler miDistributionRemove.Click, AddressOf OnRemoveDistribution
                 myMenu.Items.Add(miDistributionRemove)

@@ -106,7 +106,7 @@ Partial Public Class PowerWindow
                 ' do the sub menu items
                 MyMenu = New C1.Win.C1Ribbon.RibbonMenu()
                 MyMenu.Text = MyTitle
-                MyMenu.SmallImage = Me.SmallImageList.Images(77)
+                MyMenu.SmallImage = Me.ImageList16.Images(77)
 
                 RBEdit = New C1.Win.C1Ribbon.RibbonButton(CStr(ConditionalEditText()))
                 ' The edit and remove handlers read the target measure from the tag.
@@ -115,7 +115,7 @@ Partial Public Class PowerWindow
                 MyMenu.Items.Add(RBEdit)
 
                 RBRemove = New C1.Win.C1Ribbon.RibbonButton(CStr(ConditionalRemoveText()))
-                RBRemove.SmallImage = Me.SmallImageList.Images(7)
+                RBRemove.SmallImage = Me.ImageList16.Images(7)
                 RBRemove.Tag = MyMeasure
                 AddHandler RBRemove.Click, AddressOf OnRemoveException
                 MyMenu.Items.Add(RBRemove)

@@ -43,7 +43,7 @@ Partial Public Class PowerWindow
 
       If (MySender Is Nothing) Then Return
 
-      oPivotGraph = CType(ActivePivotTable(), PivotGraph)
+      oPivotGraph = CType(Me.PivotTable(), PivotGraph)
       If (oPivotGraph Is Nothing) Then Return
       ' Without data, a query, a cell set or its axes there is nothing to label, so the chart and
       ' the ribbon are left unchanged.

@@ -55,7 +55,7 @@ Partial Public Class PowerWindow
 
         For Each MyMeasure In MyMeasures
             MyMeasureMenu = New C1.Win.C1Ribbon.RibbonButton(MyMeasure.Name)
-            MyMeasureMenu.SmallImage = SmallImageList.Images(77)
+            MyMeasureMenu.SmallImage = Me.ImageList16.Images(77)
 
             MyMeasureQuery = New PivotGraphQuery
             MyMeasureQuery.Caption = MyMeasure.Name
@@ -156,7 +156,7 @@ Partial Public Class PowerWindow
 
         For Each MyMeasure In MyMeasures
             MyMeasureMenu = New C1.Win.C1Ribbon.RibbonButton(MyMeasure.Name)
-            MyMeasureMenu.SmallImage = SmallImageList.Images(77)
+            MyMeasureMenu.SmallImage = Me.ImageList16.Images(77)
 
             MyMeasureQuery = New PivotGraph3DQuery
             MyMeasureQuery.Caption = MyMeasure.Name

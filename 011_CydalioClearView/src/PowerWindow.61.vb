@@ -172,9 +172,9 @@ Partial Public Class PowerWindow
         ' without a message.
         If Not MyRibbonButton.Tag.GetType() Is GetType(Hierarchy) Then Exit Sub
 
-        If Me.ActivePivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActivePivotTable.RunCommand(PivotTableOperations.RemoveSubcube, MyRibbonButton.Tag)
+        Me.PivotTable.RunCommand(PivotTableOperations.RemoveSubcube, MyRibbonButton.Tag)
     End Sub
 
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
@@ -183,7 +183,7 @@ Partial Public Class PowerWindow
 
         If MySender Is Nothing Then Exit Sub
 
-        If Me.ActivePivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         MyHierarchy = Nothing
 
@@ -200,7 +200,7 @@ Partial Public Class PowerWindow
 
         If Not MyHierarchy.GetType() Is GetType(Hierarchy) Then Exit Sub
 
-        Me.ActivePivotTable.RunCommand(PivotTableOperations.ReplaceSubcube, MyHierarchy)
+        Me.PivotTable.RunCommand(PivotTableOperations.ReplaceSubcube, MyHierarchy)
     End Sub
 #End Region
 

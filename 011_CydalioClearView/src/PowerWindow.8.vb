@@ -40,7 +40,7 @@ Partial Public Class PowerWindow
 			
 			RSBDistributionSelected = New C1.Win.C1Ribbon.RibbonSplitButton
 			With RSBDistributionSelected
-				.LargeImage = LargeImageList.Images(54)
+				.LargeImage = Me.ImageList32.Images(54)
 				.Text = "(none)"
 				.Name = "RBDistributionSelected"
 			End With
@@ -65,7 +65,7 @@ Partial Public Class PowerWindow
 			
 			RBDistributionExplorer = New C1.Win.C1Ribbon.RibbonSplitButton
 			With RBDistributionExplorer
-				.LargeImage = LargeImageList.Images(59)
+				.LargeImage = Me.ImageList32.Images(59)
 				.Text = "Show"
 				.Name = "RBDistributionExplorer"
 			End With
@@ -74,14 +74,14 @@ Partial Public Class PowerWindow
 			With RBDistributionShowRanges
 				.Text = "Ranges"
 				.Name = "RBDistributionShowRanges"
-				.SmallImage = SmallImageList.Images(100)
+				.SmallImage = Me.ImageList16.Images(100)
 			End With
 			
 			RBDistributionShowRangeData = New C1.Win.C1Ribbon.RibbonButton
 			With RBDistributionShowRangeData
 				.Text = "Range data"
 				.Name = "RBDistributionShowRangeData"
-				.SmallImage = SmallImageList.Images(100)
+				.SmallImage = Me.ImageList16.Images(100)
 			End With
 			
 			' Items are added in display order, with separators between the measure, check, run

@@ -88,13 +88,13 @@ Partial Public Class PowerWindow
                                     ' image.
                                     Select Case True
                                         Case dimension.IsMeasures
-                                            ribbonSegment.SmallImage = SmallImageList.Images(54)
+                                            ribbonSegment.SmallImage = Me.ImageList16.Images(54)
                                         Case dimension.IsTime
-                                            ribbonSegment.SmallImage = SmallImageList.Images(51)
+                                            ribbonSegment.SmallImage = Me.ImageList16.Images(51)
                                         Case dimension.IsParentChild
-                                            ribbonSegment.SmallImage = SmallImageList.Images(52)
+                                            ribbonSegment.SmallImage = Me.ImageList16.Images(52)
                                         Case Else
-                                            ribbonSegment.SmallImage = SmallImageList.Images(53)
+                                            ribbonSegment.SmallImage = Me.ImageList16.Images(53)
                                     End Select
                                     ' The label falls back from DisplayName to Name to "Unknown".
                                     If String.IsNullOrEmpty(columnName) Then columnName = CType(dimension.Name, String)
@@ -125,8 +125,8 @@ Partial Public Class PowerWindow
                             Dim ribbonMeasures As New RibbonButton
                             measureName = CType(segmentMeasure.DisplayName, String)
                             ribbonSegment = New CVRibbonButton
-                            ribbonMeasures.SmallImage = SmallImageList.Images(54)
-                            ribbonMeasures.LargeImage = LargeImageList.Images(77)
+                            ribbonMeasures.SmallImage = Me.ImageList16.Images(54)
+                            ribbonMeasures.LargeImage = Me.ImageList32.Images(77)
                             If measureName Is Nothing OrElse measureName.Length = 0 Then measureName = CType(segmentMeasure.Name, String)
                             If measureName Is Nothing OrElse measureName.Length = 0 Then measureName = "Unknown"
                             If measureName.Length > 20 Then
@@ -158,7 +158,7 @@ Partial Public Class PowerWindow
                                     groupTimeFrame.Text = segmentName.Substring(0, Math.Min(20, segmentName.Length)) & "..."
                                 End If
 
-                                optionTimeFrame.LargeImage = LargeImageList.Images(45)
+                                optionTimeFrame.LargeImage = Me.ImageList32.Images(45)
                                 optionTimeFrame.ToolTip = "Organize Measures"
                                 ' The tooltip depends on whether the filter's hierarchy is the
                                 ' measures hierarchy.

@@ -57,7 +57,7 @@ Partial Public Class PowerWindow
             RSBSegSelectedMeasure = New C1.Win.C1Ribbon.RibbonSplitButton()
             ' Image indexes are fixed positions in the form's image lists. Reordering a list
             ' changes these icons, and an index past its end throws.
-            RSBSegSelectedMeasure.SmallImage = Me.SmallImageList.Images(54)
+            RSBSegSelectedMeasure.SmallImage = Me.ImageList16.Images(54)
             RSBSegSelectedMeasure.Text = "(none)"
             RSBSegSelectedMeasure.Name = "RSBSegmentation3Selected"
             Me.RGSegMeasure.Items.Add(RSBSegSelectedMeasure)
@@ -71,17 +71,17 @@ Partial Public Class PowerWindow
 
             RTBSegTypeSimple.Visible = False
             RTBSegTypeSimple.Name = "RTBSegmentation3TypeSimple"
-            RTBSegTypeSimple.SmallImage = Me.SmallImageList.Images(8)
+            RTBSegTypeSimple.SmallImage = Me.ImageList16.Images(8)
             RTBSegTypeSimple.Text = "Single Segment"
 
             RTBSegTypeContribution.Visible = False
             RTBSegTypeContribution.Name = "RTBSegmentation3TypeContribution"
             RTBSegTypeContribution.Text = "Contribution"
-            RTBSegTypeContribution.SmallImage = Me.SmallImageList.Images(10)
+            RTBSegTypeContribution.SmallImage = Me.ImageList16.Images(10)
 
             RTBSegTypeMembers.Visible = False
             RTBSegTypeMembers.Name = "RTBSegmentation3TypeMembers"
-            RTBSegTypeMembers.SmallImage = Me.SmallImageList.Images(9)
+            RTBSegTypeMembers.SmallImage = Me.ImageList16.Images(9)
             RTBSegTypeMembers.Text = "Members"
 
             Me.RGSegType.Items.Add(RTBSegTypeSimple)
@@ -96,22 +96,22 @@ Partial Public Class PowerWindow
             RBSegViewSimulationSource.Visible = False
             RBSegViewSimulationSource.Name = "RBSegmentation3ViewSimulationSource"
             RBSegViewSimulationSource.Text = "Simulation Source"
-            RBSegViewSimulationSource.SmallImage = Me.SmallImageList.Images(7)
+            RBSegViewSimulationSource.SmallImage = Me.ImageList16.Images(7)
 
             RBSegViewDefault.Visible = False
             RBSegViewDefault.Name = "RBSegmentation3ViewDefault"
             RBSegViewDefault.Text = "View Source"
-            RBSegViewDefault.LargeImage = Me.LargeImageList.Images(103)
+            RBSegViewDefault.LargeImage = Me.ImageList32.Images(103)
 
             RBSegViewContribution.Visible = False
             RBSegViewContribution.Name = "RBSegmentation3ViewContribution"
             RBSegViewContribution.Text = "View Contribution"
-            RBSegViewContribution.LargeImage = Me.LargeImageList.Images(105)
+            RBSegViewContribution.LargeImage = Me.ImageList32.Images(105)
 
             RBSegViewMembers.Visible = False
             RBSegViewMembers.Name = "RBSegmentationViewMembers3"
             RBSegViewMembers.Text = "View Members"
-            RBSegViewMembers.LargeImage = Me.LargeImageList.Images(104)
+            RBSegViewMembers.LargeImage = Me.ImageList32.Images(104)
 
             ' Items appear in the order they are added. The separators split the simulation
             ' source, the three views and the segment toolbar into separate blocks.

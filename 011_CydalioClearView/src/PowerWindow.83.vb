@@ -169,7 +169,7 @@ Partial Public Class PowerWindow
 
                 MyMenu = New RibbonMenu
                 MyMenu.Text = MyCaption
-                MyMenu.SmallImage = SmallImageList.Images(77)
+                MyMenu.SmallImage = Me.ImageList16.Images(77)
 
                 MyEditButton = New RibbonButton("")
                 ' Edit and Remove share one handler each, and the measure in Tag tells the handler
@@ -179,7 +179,7 @@ Partial Public Class PowerWindow
                 MyMenu.Items.Add(MyEditButton)
 
                 MyRemoveButton = New RibbonButton("")
-                MyRemoveButton.SmallImage = SmallImageList.Images(7)
+                MyRemoveButton.SmallImage = Me.ImageList16.Images(7)
                 MyRemoveButton.Tag = MyMeasure
                 AddHandler MyRemoveButton.Click, AddressOf OnRemoveSelectedSegmentation
                 MyMenu.Items.Add(MyRemoveButton)

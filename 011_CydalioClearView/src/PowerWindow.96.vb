@@ -65,7 +65,7 @@ Partial Public Class PowerWindow
         ' not applied to the panel.
         If mvarSnapshotChanged Then Exit Sub
         If MySender Is Nothing Then Exit Sub
-        If Me.ActivePivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         MyCurrentButton = CType(RCBSimpleView.SelectedItem, C1.Win.C1Ribbon.RibbonButton)
         If MyCurrentButton Is Nothing Then
@@ -125,7 +125,7 @@ Partial Public Class PowerWindow
 
         If mvarSnapshotChanged Then Exit Sub
         If MySender Is Nothing Then Exit Sub
-        If Me.ActivePivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         ' All three toggles are cleared first, so only the clicked one ends up pressed and
         ' they act as one choice. A sender that is none of them leaves all three up and every
@@ -137,18 +137,18 @@ Partial Public Class PowerWindow
         Select Case True
             Case MySender Is RTBNone
                 RTBNone.Pressed = True
-                If Not Me.ActivePivotTable Is Nothing Then
-                    Me.ActivePivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.None
+                If Not Me.PivotTable Is Nothing Then
+                    Me.PivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.None
                 End If
             Case MySender Is RTBSimple
                 RTBSimple.Pressed = True
-                If Not Me.ActivePivotTable Is Nothing Then
-                    Me.ActivePivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.Simple
+                If Not Me.PivotTable Is Nothing Then
+                    Me.PivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.Simple
                 End If
             Case MySender Is RTBIcons
                 RTBIcons.Pressed = True
-                If Not Me.ActivePivotTable Is Nothing Then
-                    Me.ActivePivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.Icons
+                If Not Me.PivotTable Is Nothing Then
+                    Me.PivotTable.PivotGrid.SnapShotSetter = Cydalio.Win.OLAP.SnapShotSetterType.Icons
                 End If
         End Select
 
@@ -183,19 +183,19 @@ Partial Public Class PowerWindow
             ' these three cases leaves the pickers as they were.
             Select Case MyCurrentSimpleviewColor
                 Case Cydalio.Win.OLAP.SnapshotSimpleColors.Positive
-                    RCBSimpleForeColor.Color = Me.ActivePivotTable.PivotGrid.PositiveForeColor
-                    RCBSimpleBackColor.Color = Me.ActivePivotTable.PivotGrid.PositiveBackColor
+                    RCBSimpleForeColor.Color = Me.PivotTable.PivotGrid.PositiveForeColor
+                    RCBSimpleBackColor.Color = Me.PivotTable.PivotGrid.PositiveBackColor
                 Case Cydalio.Win.OLAP.SnapshotSimpleColors.Neutral
-                    RCBSimpleForeColor.Color = Me.ActivePivotTable.PivotGrid.NeutralForeColor
-                    RCBSimpleBackColor.Color = Me.ActivePivotTable.PivotGrid.NeutralBackColor
+                    RCBSimpleForeColor.Color = Me.PivotTable.PivotGrid.NeutralForeColor
+                    RCBSimpleBackColor.Color = Me.PivotTable.PivotGrid.NeutralBackColor
                 Case Cydalio.Win.OLAP.SnapshotSimpleColors.Negative
-                    RCBSimpleForeColor.Color = Me.ActivePivotTable.PivotGrid.NegativeForeColor
-                    RCBSimpleBackColor.Color = Me.ActivePivotTable.PivotGrid.NegativeBackColor
+                    RCBSimpleForeColor.Color = Me.PivotTable.PivotGrid.NegativeForeColor
+                    RCBSimpleBackColor.Color = Me.PivotTable.PivotGrid.NegativeBackColor
             End Select
 
-            If Not Me.ActivePivotTable Is Nothing Then
-                Me.ActivePivotTable.InitiateSimpleView()
-                Me.ActivePivotTable.RefreshSimpleView()
+            If Not Me.PivotTable Is Nothing Then
+                Me.PivotTable.InitiateSimpleView()
+                Me.PivotTable.RefreshSimpleView()
             End If
         End If
 
@@ -257,9 +257,9 @@ Partial Public Class PowerWindow
                     RTBIconUp.SmallImage = Me.RibbonImages.Images(146)
             End Select
 
-            If Not Me.ActivePivotTable Is Nothing Then
-                Me.ActivePivotTable.InitiateSimpleView()
-                Me.ActivePivotTable.RefreshSimpleView()
+            If Not Me.PivotTable Is Nothing Then
+                Me.PivotTable.InitiateSimpleView()
+                Me.PivotTable.RefreshSimpleView()
             End If
         End If
 
