@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Colours of the colour schemas that SkinColorConstants of Cydalio.Common does not hold: the
-''' panels' back colours in the older schemas and the resize bar colour of each style.
+''' panels' back colours in the older schemas, the resize bar colour of each style and the start
+''' page's back colours.
 ''' </summary>
 Friend Module SchemaColors
     Public ReadOnly BlueSchemaColor As Color = Color.FromArgb(191, 219, 255)
@@ -18,4 +19,13 @@ Friend Module SchemaColors
     Public ReadOnly Office2003ResizeBarColor As Color = Color.FromArgb(158, 190, 245)
     Public ReadOnly Office2007ResizeBarColor As Color = Color.FromArgb(191, 219, 255)
     Public ReadOnly Office2010ResizeBarColor As Color = Color.FromArgb(207, 221, 238)
+    Public ReadOnly AutomaticBackColor As Color = SystemColors.Control
+    Public ReadOnly CorporateIdentityBackColor As Color = Color.FromArgb(221, 231, 238)
+    Public ReadOnly CustomerBackColor As Color = Color.FromArgb(239, 239, 239)
+    Public ReadOnly ParentContainerBackColor As Color = SystemColors.Window
+    Public ReadOnly OfficeStyleBackColor As Color = Color.FromArgb(188, 205, 227)
+    Public ReadOnly Vs2005BackColor As Color = Color.FromArgb(246, 245, 244)
+    Public ReadOnly OfficeStyleBackColor1 As Color = Color.FromArgb(227, 239, 255)
+    Public ReadOnly Vs2005BackColor1 As Color = Color.FromArgb(252, 252, 249)
+    Public ReadOnly CorporateIdentityBackColor1 As Color = Color.FromArgb(241, 245, 248)
 End Module

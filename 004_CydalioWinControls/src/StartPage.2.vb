@@ -98,37 +98,19 @@ Partial Public Class StartPage
 
   Protected Overridable Sub OnNodePropertyChanged(ByVal MyNode As StartPageNode, ByVal MyProperty As StartPageNode.Property, ByVal MyValue As Object)
     Select Case MyProperty
-      Case StartPageNode.Property.Text
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
+      Case StartPageNode.Property.Caption
+        Me.StartPageContainer.Invalidate(MyNode.Bounds, True)
       Case StartPageNode.Property.ForeColor
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
+        Me.StartPageContainer.Invalidate(MyNode.Bounds, True)
       Case StartPageNode.Property.Image
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.Description
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.DescriptionColor
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.HoverColor
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
+        Me.StartPageContainer.Invalidate(MyNode.Bounds, True)
       ' A BackColor change causes no repaint here.
-      Case StartPageNode.Property.BackColor
-      Case StartPageNode.Property.IsVisible
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.IsSelected
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.IsEnabled
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
+      Case StartPageNode.Property.BackColor1
       Case StartPageNode.Property.Font
         ' Font, DescriptionFont and ImageSize change entry heights, so sizes are worked out
         ' again before the node is repainted.
         Me.DefineNodeSize()
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.DescriptionFont
-        Me.DefineNodeSize()
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
-      Case StartPageNode.Property.ImageSize
-        Me.DefineNodeSize()
-        Me.Canvas.Invalidate(MyNode.Bounds, True)
+        Me.StartPageContainer.Invalidate(MyNode.Bounds, True)
     End Select
   End Sub
 
@@ -140,7 +122,7 @@ Partial Public Class StartPage
     If MyRecalculate Then
       Me.DefineNodeSize()
     End If
-    Me.Canvas.Invalidate(MyNode.Bounds, True)
+    Me.StartPageContainer.Invalidate(MyNode.Bounds, True)
   End Sub
 
   Public Sub Redraw(Optional ByVal MyRecalculate As Boolean = True)
@@ -153,11 +135,8 @@ Partial Public Class StartPage
   Protected Overridable Sub OnLevelPropertyChanged(ByVal MyLevel As StartPageLevel, ByVal MyProperty As StartPageLevel.Property, ByVal MyValue As Object)
     If MyLevel Is Nothing Then Exit Sub
     Select Case MyProperty
-      Case StartPageLevel.Property.FirstNode
+      Case StartPageLevel.Property.NodeInserted
         ' The type check needs exactly StartPageNode, so a subclass instance is ignored.
-        ' FirstNode, SelectedNode and LastNode are only checked and cause no repaint.
-        If MyValue Is Nothing OrElse MyValue.GetType() IsNot GetType(StartPageNode) Then Exit Sub
-      Case StartPageLevel.Property.Node
         If MyValue Is Nothing OrElse MyValue.GetType() IsNot GetType(StartPageNode) Then Exit Sub
         Dim tmpSuperTab As StartPageNode = DirectCast(MyValue, StartPageNode)
 
@@ -165,11 +144,7 @@ Partial Public Class StartPage
         ' OnNodePropertyChanged.
         AddHandler tmpSuperTab.PropertyChanged, AddressOf Me.OnNodePropertyChanged
         Me.DefineNodeSize()
-        Me.Canvas.Invalidate(MyLevel.Bounds, True)
-      Case StartPageLevel.Property.SelectedNode
-        If MyValue Is Nothing OrElse MyValue.GetType() IsNot GetType(StartPageNode) Then Exit Sub
-      Case StartPageLevel.Property.LastNode
-        If MyValue Is Nothing OrElse MyValue.GetType() IsNot GetType(StartPageNode) Then Exit Sub
+        Me.StartPageContainer.Invalidate(MyLevel.Bounds, True)
     End Select
   End Sub
 #End Region
@@ -184,7 +159,7 @@ Partial Public Class StartPage
   ''' </summary>
   Protected Overridable Sub DefineBackColor(ByVal MyBackColor As Color)
     MyBase.BackColor = MyBackColor
-    Me.Canvas.BackColor = Color.Transparent
+    Me.StartPageContainer.BackColor = Color.Transparent
 
     Me.mvarBackColour1 = Color.Transparent
     Me.mvarBackColour2 = Color.Transparent
@@ -196,12 +171,10 @@ Partial Public Class StartPage
     Dim tmpFont As Font = New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
 
     Select Case Me.mvarSuperNodeSize
-      Case SPNodeSizeEnum.Medium
+      Case SPNodeSizeEnum.NodeSizeMedium
         tmpFont = New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
-      Case SPNodeSizeEnum.Large
+      Case SPNodeSizeEnum.NodeSizeLarge
         tmpFont = New Font(Me.Font.FontFamily, Me.Font.Size + 2.0F, FontStyle.Bold, GraphicsUnit.Point)
-      Case SPNodeSizeEnum.XLarge
-        tmpFont = New Font(Me.Font.FontFamily, Me.Font.Size + 4.0F, FontStyle.Bold, GraphicsUnit.Point)
     End Select
 
     Dim hasTabs As Boolean = tmpFont IsNot Nothing

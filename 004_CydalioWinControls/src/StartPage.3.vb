@@ -35,17 +35,17 @@ Partial Public Class StartPage
 		' There is no Case Else, so any other size keeps the width, spacing and shadow values from
 		' the last call.
 		Select Case Me.mvarSuperNodeSize
-			Case SPNodeSizeEnum.Small
+			Case SPNodeSizeEnum.NodeSizeSmall
 				Me.mvarNodeWidth = 120
 				Me.mvarNodeHSpace = 6
 				Me.mvarNodeVSpace = 10
 				Me.mvarNodeShadowDepth = 2
-			Case SPNodeSizeEnum.Medium
+			Case SPNodeSizeEnum.NodeSizeMedium
 				Me.mvarNodeWidth = 160
 				Me.mvarNodeHSpace = 8
 				Me.mvarNodeVSpace = 12
 				Me.mvarNodeShadowDepth = 4
-			Case SPNodeSizeEnum.Large
+			Case SPNodeSizeEnum.NodeSizeLarge
 				Me.mvarNodeWidth = 200
 				Me.mvarNodeHSpace = 10
 				Me.mvarNodeVSpace = 14
@@ -72,9 +72,9 @@ Partial Public Class StartPage
 		For Each MyLevel In Me.mvarSuperLevels
 			MyRectangle = New Rectangle(0, MaxY, MyWidth, Me.mvarLevelHeight)
 
-			MyLevel.ClientRectangle = MyRectangle
-			MyLevel.ImageRectangle = New Rectangle(-1, -1, -999, -999)
-			MyLevel.ItemIndex = LevelIndex
+			MyLevel.Bounds = MyRectangle
+			MyLevel.DrawBounds = New Rectangle(-1, -1, -999, -999)
+			MyLevel.Index = LevelIndex
 
 			'Recalculate Children
 			RecalculateSuperNodes(MyLevel)
@@ -90,23 +90,23 @@ Partial Public Class StartPage
 
 	Protected Sub RecalculateSuperNodes(ByVal MyLevel As StartPageLevel)
 
-		If MyLevel.Nodes Is Nothing Then Return
-		If MyLevel.Nodes.Count <= 0 Then Return
+		If MyLevel.StartPageNodes Is Nothing Then Return
+		If MyLevel.StartPageNodes.Count <= 0 Then Return
 
-		Dim MyRectangle As Rectangle = MyLevel.ClientRectangle
+		Dim MyRectangle As Rectangle = MyLevel.Bounds
 		Dim NodeRectangle As Rectangle
 
 		Dim LeftBound As Integer = MyRectangle.X
 		Dim UpperBound As Integer = MyRectangle.Y + 1
 		Dim node As StartPageNode
 		Dim OldNodeIndex As Integer = 0
-		For Each node In MyLevel.Nodes
+		For Each node In MyLevel.StartPageNodes
 			'Set node rectangle
 			NodeRectangle = New Rectangle(LeftBound, UpperBound, Me.mvarNodeWidth, MyRectangle.Height - 2)
 
-			node.ClientRectangle = NodeRectangle
-			node.ImageRectangle = New Rectangle(-1, -1, -999, -999)
-			node.ItemIndex = OldNodeIndex
+			node.Bounds = NodeRectangle
+			node.DrawBounds = New Rectangle(-1, -1, -999, -999)
+			node.Index = OldNodeIndex
 
 			LeftBound = LeftBound + Me.mvarNodeWidth + Me.mvarNodeHSpace
 			OldNodeIndex += 1
@@ -127,9 +127,9 @@ Partial Public Class StartPage
 
 		Dim MyLevel As StartPageLevel
 		For Each MyLevel In Me.mvarSuperLevels
-			If MyLevel.Nodes.Count > 0 Then
-				If CurX < MyLevel.Nodes.Count * (Me.mvarNodeWidth + Me.mvarNodeHSpace) Then
-					CurX = MyLevel.Nodes.Count * (Me.mvarNodeWidth + Me.mvarNodeHSpace)
+			If MyLevel.StartPageNodes.Count > 0 Then
+				If CurX < MyLevel.StartPageNodes.Count * (Me.mvarNodeWidth + Me.mvarNodeHSpace) Then
+					CurX = MyLevel.StartPageNodes.Count * (Me.mvarNodeWidth + Me.mvarNodeHSpace)
 				End If
 			End If
 		Next
@@ -143,23 +143,23 @@ Partial Public Class StartPage
 		Confirmed = Not (MyLevel Is Nothing)
 		If Not Confirmed Then Return
 
-		MyLevel.SuperStartPage = Me
+		MyLevel.StartPage = Me
 	End Sub
 	Protected Overridable Sub RemoveSuperLevel(ByVal MyLevel As StartPageLevel)
 		Dim Confirmed As Boolean
 		Confirmed = Not (MyLevel Is Nothing)
 		If Not Confirmed Then Return
 
-		MyLevel.SuperStartPage = Nothing
+		MyLevel.StartPage = Nothing
 	End Sub
 	Protected Overridable Sub DrawNodes(ByVal MyLevel As StartPageLevel, ByVal e As PaintEventArgs)
-		If MyLevel.Nodes Is Nothing Then Return
-		If MyLevel.Nodes.Count <= 0 Then Return
+		If MyLevel.StartPageNodes Is Nothing Then Return
+		If MyLevel.StartPageNodes.Count <= 0 Then Return
 
 		Using NodeBrush As New SolidBrush(Me.BackColor)
 			Dim MyNode As StartPageNode
-			For Each MyNode In MyLevel.Nodes
-				e.Graphics.FillEllipse(NodeBrush, MyNode.ClientRectangle)
+			For Each MyNode In MyLevel.StartPageNodes
+				e.Graphics.FillEllipse(NodeBrush, MyNode.Bounds)
 			Next
 		End Using
 	End Sub

@@ -36,7 +36,7 @@ Partial Public Class StartPage
                 ' Both edges count here, so a height equal to rect.Bottom still hits this
                 ' level. The Point overload behaves differently because it uses
                 ' Rectangle.Contains.
-                If MyPoint >= CurrentLevel.rect.Y AndAlso MyPoint <= CurrentLevel.rect.Bottom Then
+                If MyPoint >= CurrentLevel.Bounds.Y AndAlso MyPoint <= CurrentLevel.Bounds.Bottom Then
                     OutLevel = iCounter
                     Exit For
                 End If
@@ -64,7 +64,7 @@ Partial Public Class StartPage
 
             For Each CurrentLevel In mvarSuperLevels
                 iCounter = mvarSuperLevels.IndexOf(CurrentLevel)
-                CurrentRect = CurrentLevel.rect
+                CurrentRect = CurrentLevel.Bounds
                 ' Rectangle.Contains excludes the right and bottom edges, so a point lying
                 ' exactly on rect.Bottom gets -1 here but is matched by the Integer overload.
                 HitTest = CurrentRect.Contains(MyPoint)
@@ -94,7 +94,7 @@ Partial Public Class StartPage
         strValue &= "BackColor2:" & Me.BackColor2.ToString & ";"
         strValue &= "BackColor1:" & Me.BackColor1.ToString & ";"
         strValue &= "GradientMode:" & Me.GradientMode.ToString & ";"
-        strValue &= "SuperNodeSize:" & Me.SuperNodeSize.ToString & ";"
+        strValue &= "SuperNodeSize:" & Me.SPNodeSize.ToString & ";"
 
         Return strValue
 
@@ -117,7 +117,7 @@ Partial Public Class StartPage
         tmpColor2 = Me.BackColor2
         tmpColor1 = Me.BackColor1
         tmpGradientMode = Me.GradientMode
-        tmpSuperNodeSize = Me.SuperNodeSize
+        tmpSuperNodeSize = Me.SPNodeSize
 
         arrString = MyString.Split(";"c)
 
@@ -276,7 +276,7 @@ Partial Public Class StartPage
                         Me.BackColor = Vs2005BackColor
                 End Select
 
-                Me.RootPanel.BackColor = Me.BackColor
+                Me.StartPageContainer.BackColor = Me.BackColor
                 ' Both gradient colours are set to the same value, so after a schema change
                 ' the gradient is flat until the colours are changed again.
                 mvarBackColour1 = Me.BackColor

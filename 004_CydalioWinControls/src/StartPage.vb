@@ -58,8 +58,6 @@ Partial Public Class StartPage
         '
         Me.StartPageContainerControl.BackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(205, Byte), Integer), CType(CType(227, Byte), Integer))
         Me.StartPageContainerControl.BackgroundImage = Nothing
-        Me.StartPageContainerControl.CanvasSize = New System.Drawing.Size(0, 0)
-        Me.StartPageContainerControl.DisplayOffset = New System.Drawing.Point(0, 0)
         Me.StartPageContainerControl.Dock = System.Windows.Forms.DockStyle.Fill
         Me.StartPageContainerControl.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.StartPageContainerControl.Location = New System.Drawing.Point(0, 0)
@@ -69,8 +67,6 @@ Partial Public Class StartPage
         '
         'StartPage
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(205, Byte), Integer), CType(CType(227, Byte), Integer))
         Me.Controls.Add(Me.StartPageContainerControl)
         Me.Name = "StartPage"

@@ -30,8 +30,6 @@ Partial Public Class StartPageContainer
         '
         'StartPageContainer
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(205, Byte), Integer), CType(CType(227, Byte), Integer))
         Me.Name = "StartPageContainer"
         Me.ResumeLayout(False)
