@@ -26,6 +26,19 @@ Namespace Olap.Data
         Option_SearchConditions = 13
         Option_OpeningPeriod = 14
         Option_ClosingPeriod = 15
+        Children = Option_Children
+        Descendants = Option_Descendants
+        Filter = Option_Filter
+        PrevMember = Option_PrevMember
+        NextMember = Option_NextMember
+        LastPeriods = Option_LastPeriods
+        FirstChild = Option_FirstChild
+        FirstSibling = Option_FirstSibling
+        LastChild = Option_LastChild
+        LastSibling = Option_LastSibling
+        SearchConditions = Option_SearchConditions
+        OpeningPeriod = Option_OpeningPeriod
+        ClosingPeriod = Option_ClosingPeriod
 
     End Enum
 #End Region
