@@ -12,6 +12,8 @@ Partial Public Class StartPage
 
     Public Enum PropertyEnum
         ItemDropped
+        PropText
+        Value
     End Enum
 
 #End Region

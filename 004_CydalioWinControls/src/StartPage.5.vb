@@ -31,7 +31,7 @@ Partial Public Class StartPage
 
         ' The cursor is reset before any test, so it only stays a hand while the pointer is over a
         ' matching node; leaving all nodes restores the default.
-        Me.SuperTreeContainer.Cursor = Cursors.Default
+        Me.StartPageContainer.Cursor = Cursors.Default
 
         If mvarSuperLevels Is Nothing Then Exit Sub
         ' With no levels the handler raises no event at all, and the cursor stays default.
@@ -53,13 +53,13 @@ Partial Public Class StartPage
                 'If the point falls within the rectangle
                 lblnIsInCollapseableNode = lrectNode.Contains(e.X, e.Y)
                 If lblnIsInCollapseableNode Then
-                    lblnHasSubNodes = Not (lclsSuperLevel.Levels Is Nothing) AndAlso
-                            lclsSuperLevel.Levels.Count > 0
+                    lblnHasSubNodes = Not (lclsSuperLevel.StartPageNodes Is Nothing) AndAlso
+                            lclsSuperLevel.StartPageNodes.Count > 0
 
                     If lblnHasSubNodes Then
 
                         'Check each of the nodes in the lower level
-                        For Each lclsSuperNode In lclsSuperLevel.Levels
+                        For Each lclsSuperNode In lclsSuperLevel.StartPageNodes
                             lclsRect = lclsSuperNode.Bounds
                             lblnIsCollapseable = lclsRect.Contains(e.X, e.Y)
 
@@ -67,12 +67,12 @@ Partial Public Class StartPage
                                 'Check whether a tool tip exists
                                 'For the node
                                 If Not lclsSuperNode.ToolTip Is Nothing Then
-                                    Me.SuperTreeContainer.Cursor = Cursors.Hand
+                                    Me.StartPageContainer.Cursor = Cursors.Hand
                                 Else
                                     'True, if this super node is a report
-                                    lenmNodeType = lclsSuperNode.NodeType
+                                    lenmNodeType = lclsSuperNode.Type
                                     If lenmNodeType = SPNodeTypeEnum.Report Then
-                                        Me.SuperTreeContainer.Cursor = Cursors.Hand
+                                        Me.StartPageContainer.Cursor = Cursors.Hand
                                     End If
                                 End If
 
@@ -131,13 +131,13 @@ Partial Public Class StartPage
 
                 'If the scrolled point falls within the rectangle
                 If lrectNode.Contains(e.X - lptScrolled.X, e.Y - lptScrolled.Y) Then
-                    lblnHasSubNodes = Not (lclsLevel.Levels Is Nothing) AndAlso
-                            lclsLevel.Levels.Count > 0
+                    lblnHasSubNodes = Not (lclsLevel.StartPageNodes Is Nothing) AndAlso
+                            lclsLevel.StartPageNodes.Count > 0
 
                     If lblnHasSubNodes Then
 
                         'Check each of the nodes in the lower level
-                        For Each lclsSuperNode In lclsLevel.Levels
+                        For Each lclsSuperNode In lclsLevel.StartPageNodes
                             ' When scrolled, only the node text area counts as a hit. The event
                             ' still carries the full Bounds.
                             lclsRect = lclsSuperNode.TextBounds
@@ -149,12 +149,12 @@ Partial Public Class StartPage
                                 lblnIsCollapseable = Not lclsSuperNode.ToolTip Is Nothing
 
                                 If lblnIsCollapseable Then
-                                    Me.SuperTreeContainer.Cursor = Cursors.Hand
+                                    Me.StartPageContainer.Cursor = Cursors.Hand
                                 Else
                                     'True, if this super node is a report group
-                                    lenmNodeType = lclsSuperNode.NodeType
+                                    lenmNodeType = lclsSuperNode.Type
                                     If lenmNodeType = SPNodeTypeEnum.ReportGroup Then
-                                        Me.SuperTreeContainer.Cursor = Cursors.Hand
+                                        Me.StartPageContainer.Cursor = Cursors.Hand
                                     End If
                                 End If
 

@@ -14,6 +14,11 @@ Partial Public Class StartPage
         mvarImageWidth = 32
         mvarFormatString = String.Empty
         AddHandler Me.StartPageContainer.Paint, AddressOf OnStartPageContainerPaint
+        AddHandler Me.StartPageContainer.MouseMove, AddressOf OnSuperTreeContainerMouseMove
+        AddHandler Me.StartPageContainer.MouseUp, AddressOf OnSuperTreeContainerMouseUp
+        AddHandler Me.StartPageContainer.DragOver, AddressOf OnSuperTreeContainerDragOver
+        AddHandler Me.StartPageContainer.DragDrop, AddressOf OnSuperTreeContainerDragDrop
+        Me.StartPageContainer.AllowDrop = True
         Me.StartPageContainer.ControlPanel = Me
         Me.DefineNodeSize()
     End Sub
@@ -39,6 +44,68 @@ Partial Public Class StartPage
         MyStartPage.DefineNodeSize()
         MyStartPage.Recalculate()
         MyStartPage.StartPageContainer.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' The scroll offset of the page, negative once scrolled, as AutoScrollPosition gives it.
+    ''' </summary>
+    <System.ComponentModel.Browsable(False)> _
+    Public ReadOnly Property CustomScrollPosition() As Point
+        Get
+            Return Me.AutoScrollPosition
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The node under a point of the container, in page coordinates; Nothing between nodes.
+    ''' </summary>
+    Protected Function GetNodeAt(ByVal MyPoint As Point) As StartPageNode
+        If mvarSuperLevels Is Nothing Then Return Nothing
+        MyPoint.Offset(-Me.AutoScrollPosition.X, -Me.AutoScrollPosition.Y)
+        For Each MyLevel As StartPageLevel In mvarSuperLevels
+            If Not MyLevel.Bounds.Contains(MyPoint) Then Continue For
+            For Each MyNode As StartPageNode In MyLevel.StartPageNodes
+                If MyNode.Bounds.Contains(MyPoint) Then Return MyNode
+            Next
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' A click on a node raises SuperNodeClick and SuperNodeMouseUp with the node.
+    ''' </summary>
+    Protected Overridable Sub OnSuperTreeContainerMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim MyNode As StartPageNode = GetNodeAt(e.Location)
+        If MyNode Is Nothing Then Exit Sub
+        RaiseEvent SuperNodeClick(Me, New NodeClickEventArgs(MyNode, MyNode.Bounds, e.Location))
+        RaiseEvent SuperNodeMouseUp(Me, New NodeMouseEventArgs(e, MyNode, MyNode.Bounds, e.Location))
+    End Sub
+
+    ''' <summary>
+    ''' A report node takes a drop that offers a single data format; the format is kept for the
+    ''' drop.
+    ''' </summary>
+    Protected Overridable Sub OnSuperTreeContainerDragOver(ByVal sender As Object, ByVal e As DragEventArgs)
+        Dim MyNode As StartPageNode = GetNodeAt(Me.StartPageContainer.PointToClient(New Point(e.X, e.Y)))
+        Dim MyFormats() As String = e.Data.GetFormats()
+        mvarFormatString = String.Empty
+        e.Effect = DragDropEffects.None
+        If MyNode Is Nothing OrElse MyFormats Is Nothing OrElse MyFormats.Length <> 1 Then Exit Sub
+        If MyNode.Type <> SPNodeTypeEnum.Report AndAlso MyNode.Type <> SPNodeTypeEnum.ReportGroup Then Exit Sub
+        mvarFormatString = MyFormats(0)
+        e.Effect = DragDropEffects.Copy
+        RaiseEvent SuperNodeDragOver(Me, New NodeDragEventArgs(e, MyNode, MyNode.Bounds, New Point(e.X, e.Y)))
+    End Sub
+
+    ''' <summary>
+    ''' A drop on the node that DragOver accepted raises PropertyChanged with ItemDropped and the
+    ''' dropped data.
+    ''' </summary>
+    Protected Overridable Sub OnSuperTreeContainerDragDrop(ByVal sender As Object, ByVal e As DragEventArgs)
+        Dim MyNode As StartPageNode = GetNodeAt(Me.StartPageContainer.PointToClient(New Point(e.X, e.Y)))
+        If MyNode Is Nothing OrElse String.IsNullOrEmpty(mvarFormatString) Then Exit Sub
+        RaiseEvent SuperNodeDragDrop(Me, New NodeDragEventArgs(e, MyNode, MyNode.Bounds, New Point(e.X, e.Y)))
+        RaiseEvent PropertyChanged(MyNode, PropertyEnum.ItemDropped, e.Data.GetData(mvarFormatString))
     End Sub
 
     Protected Sub AddNodeHandlers(ByVal MyLevel As StartPageLevel)
