@@ -44,7 +44,7 @@ Partial Public Class PowerPanels
 
 #Region "Connect"
         '-- Connect to Segmentation --'
-        mSegmentationControl = GetCurrentSegmentationControl()
+        mSegmentationControl = Me.SegmentationControl
         ' The control supplies the data source, the cube and every IND_ argument passed to the
         ' query builders.
         If mSegmentationControl Is Nothing Then Exit Sub

@@ -68,7 +68,7 @@ Partial Public Class PowerPanels
         TabFilters.Visible = TabDocument.Visible
         TabCharts.Visible = TabDocument.Visible
 
-        ButtonTableTools.Enabled = Not CurrentTable Is Nothing OrElse Not CurrentDAXTable Is Nothing OrElse Not CurrentSQLTable Is Nothing OrElse Not CurrentDistributionAnalysis Is Nothing OrElse Not CurrentSegmentationControl Is Nothing
+        ButtonTableTools.Enabled = Not CurrentTable Is Nothing OrElse Not Me.DAXTable Is Nothing OrElse Not Me.SQLTable Is Nothing OrElse Not Me.DistributionAnalysis Is Nothing OrElse Not Me.SegmentationControl Is Nothing
 
         InitialisePivotTableMenus(CurrentTable)
 

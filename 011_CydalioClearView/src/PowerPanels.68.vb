@@ -48,7 +48,7 @@ Partial Public Class PowerPanels
         Me.btnExportTable.Enabled = (Not MyPivotTable Is Nothing)
 
         ' Table design also applies when a DAX or SQL table is current.
-        Me.tabTableDesign.Visible = (Not MyPivotTable Is Nothing) OrElse (Not Me.CurrentDAXTable Is Nothing) OrElse (Not Me.CurrentSQLTable Is Nothing)
+        Me.tabTableDesign.Visible = (Not MyPivotTable Is Nothing) OrElse (Not Me.DAXTable Is Nothing) OrElse (Not Me.SQLTable Is Nothing)
 
         Me.tabPivotTableOptions.Enabled = (Not MyPivotTable Is Nothing)
         Me.tabPivotTableOptions.Visible = (Not MyPivotTable Is Nothing)

@@ -84,11 +84,11 @@ Partial Public Class PowerPanels
 
                     PivotTableO.ExecuteOperation(PivotTableOperations.ApplySegmentation, SegmentationO)
 
-                Case CurrentSegmentationControl IsNot Nothing
+                Case Me.SegmentationControl IsNot Nothing
 
                     ' CType throws InvalidCastException if the current control is not a
                     ' SegmentationControl.
-                    If CurrentSegmentationControl IsNot Nothing Then CType(CurrentSegmentationControl, SegmentationControl).ResetSegmentation(SegmentationO)
+                    If Me.SegmentationControl IsNot Nothing Then CType(Me.SegmentationControl, SegmentationControl).ResetSegmentation(SegmentationO)
 
             End Select
 

@@ -30,7 +30,7 @@ Partial Public Class PowerPanels
         ' panel, the selected source or its OLAP cube is missing.
         If MySegmentation Is Nothing Then Exit Sub
         If MySegmentation.GetSummaryPeriod Is Nothing Then Exit Sub
-        Dim segmentationPanel As Cydalio.BIAnalysis.Segmentation.SegmentationControl = Me.CurrentSegmentationControl
+        Dim segmentationPanel As Cydalio.BIAnalysis.Segmentation.SegmentationControl = Me.SegmentationControl
         If segmentationPanel Is Nothing Then Exit Sub
         Dim source As DataSource
         Dim mdx As String

@@ -99,7 +99,7 @@ Partial Public Class PowerWindow
         btnPrintDocument.Enabled = RGCurrentObject.Enabled
 
         'Tables
-        RTTableTools.Visible = gridTable IsNot Nothing OrElse CurrentSQLTable IsNot Nothing OrElse CurrentDAXTable IsNot Nothing OrElse CurrentDistributionAnalysis IsNot Nothing OrElse CurrentHierarchyTable IsNot Nothing
+        RTTableTools.Visible = gridTable IsNot Nothing OrElse Me.SQLTable IsNot Nothing OrElse Me.DAXTable IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing OrElse CurrentHierarchyTable IsNot Nothing
         InitialisePivotTableMenus(gridTable)
 
         'Sheet

@@ -60,7 +60,7 @@ Partial Public Class PowerWindow
         ribOLAPGroupResults.Visible = (MyPivotTable IsNot Nothing)
         ribOLAPResultsData.Enabled = (MyPivotTable IsNot Nothing)
         ' Export is also shown for an SQL or DAX table when there is no pivot table.
-        ribOLAPGroupExport.Visible = (MyPivotTable IsNot Nothing) OrElse (CurrentSQLTable IsNot Nothing) OrElse (CurrentDAXTable IsNot Nothing)
+        ribOLAPGroupExport.Visible = (MyPivotTable IsNot Nothing) OrElse (Me.SQLTable IsNot Nothing) OrElse (Me.DAXTable IsNot Nothing)
 
         ribOLAPCalculations.Enabled = (MyPivotTable IsNot Nothing)
         ribOLAPCalculations.Visible = (MyPivotTable IsNot Nothing)

@@ -66,8 +66,8 @@ Partial Public Class PowerWindow
                 For Each MyMeasure As PivotMeasure In Me.PivotTable.Measures
                     If MyMeasure.IsSegmentation Then MySegmentationMeasures.Add(MyMeasure)
                 Next
-            Case CurrentSegmentationControl IsNot Nothing AndAlso CurrentSegmentationControl.Measures IsNot Nothing
-                For Each MyMeasure As PivotMeasure In CurrentSegmentationControl.Measures
+            Case Me.SegmentationControl IsNot Nothing AndAlso Me.SegmentationControl.Measures IsNot Nothing
+                For Each MyMeasure As PivotMeasure In Me.SegmentationControl.Measures
                     If MyMeasure.IsSegmentation Then MySegmentationMeasures.Add(MyMeasure)
                 Next
         End Select
@@ -95,7 +95,7 @@ Partial Public Class PowerWindow
         Dim MyEnabled As Boolean
         Dim MySegmentation As Global.Cydalio.Olap.Data.Segmentation
 
-        If CurrentSegmentationControl Is Nothing Then Exit Sub
+        If Me.SegmentationControl Is Nothing Then Exit Sub
 
         RBSegAnalysisInDashboardDefault.Enabled = False
         RBSegAnalysisInDashboardMembers.Enabled = False
@@ -107,7 +107,7 @@ Partial Public Class PowerWindow
 
         ' All three sizes were released above, so a NodeSize outside these cases leaves none
         ' pressed.
-        Select Case CurrentSegmentationControl.NodeSize
+        Select Case Me.SegmentationControl.NodeSize
             Case SANodeSizeEnum.Small
                 RTBSegAnalysisNodeSizeSmall.Pressed = True
             Case SANodeSizeEnum.Medium
@@ -117,15 +117,15 @@ Partial Public Class PowerWindow
         End Select
 
         ' The numeric boxes hold Decimal values, so the settings are converted.
-        RBSegAnalysisMaxNodes.Value = New Decimal(CurrentSegmentationControl.Settings.MaxNodes)
-        RBSegAnalysisMaxMembers.Value = New Decimal(CurrentSegmentationControl.Settings.MaxMembers)
+        RBSegAnalysisMaxNodes.Value = New Decimal(Me.SegmentationControl.Settings.MaxNodes)
+        RBSegAnalysisMaxMembers.Value = New Decimal(Me.SegmentationControl.Settings.MaxMembers)
 
         MyEnabled = False
-        MyEnabled = CurrentSegmentationControl.Measure.HasSegmentation
+        MyEnabled = Me.SegmentationControl.Measure.HasSegmentation
         ' The dashboard buttons stay disabled unless the segmentation has nodes and at least one
         ' member.
         If MyEnabled Then
-            MySegmentation = CType(CurrentSegmentationControl.Measure.Analysis, Global.Cydalio.Olap.Data.Segmentation)
+            MySegmentation = CType(Me.SegmentationControl.Measure.Analysis, Global.Cydalio.Olap.Data.Segmentation)
             MyEnabled = MySegmentation.Nodes IsNot Nothing AndAlso MySegmentation.Members.Count > 0
             RBSegAnalysisInDashboardDefault.Enabled = MyEnabled
             RBSegAnalysisInDashboardMembers.Enabled = MyEnabled
