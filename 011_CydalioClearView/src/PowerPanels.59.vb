@@ -29,7 +29,7 @@ Partial Public Class PowerPanels
             MySheet = CType(CType(MySender, ToolStripMenuItem).Tag, CVReportSheet)
         Else
             CreatePivot = True
-            MySheet = CType(GetSelectedReportSheet(), CVReportSheet)
+            MySheet = CType(Me.CurrentSheet, CVReportSheet)
         End If
 
         If CreatePivot = True Then

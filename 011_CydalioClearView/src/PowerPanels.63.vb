@@ -37,14 +37,14 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub PrintPreview()
 
-        ' GetActivePanelElement is called again on the next lines, so this check only guards
+        ' CurrentDocument is read again on the next lines, so this check only guards
         ' against there being no active element at all.
-        If GetActivePanelElement(Me) Is Nothing Then Return
+        If Me.CurrentDocument Is Nothing Then Return
 
         Try
             ' If the active element is not a DockMultiReport, cpanel is Nothing and the next line
             ' throws. That exception ends in the outer Catch, so no preview opens.
-            Dim cpanel As DockMultiReport = TryCast(GetActivePanelElement(Me), DockMultiReport)
+            Dim cpanel As DockMultiReport = TryCast(Me.CurrentDocument, DockMultiReport)
             If cpanel.ViewerCollection.Count = 0 Then Return
 
             ' Despite the name, this counts all four item kinds. The filter here must stay

@@ -51,7 +51,7 @@ Partial Public Class PowerWindow
 
             Case MySender Is MenuInsertWebUrl
 
-                Dim clsReportSheet As CVReportSheet = GetCurrentReportSheet()
+                Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
 
                 If clsReportSheet Is Nothing Then Exit Sub
                 Dim strWebUrl As String = ""
@@ -82,7 +82,7 @@ Partial Public Class PowerWindow
 
             Case MySender Is MenuInsertRSReport
 
-                Dim clsReportSheet As CVReportSheet = GetCurrentReportSheet()
+                Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
 
                 If clsReportSheet Is Nothing Then Exit Sub
                 Dim strReportUrl As String = ""
@@ -125,7 +125,7 @@ Partial Public Class PowerWindow
 
                 If objResult Is Nothing Then Exit Sub
 
-                Dim clsReportSheet As CVReportSheet = GetCurrentReportSheet()
+                Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
                 If clsReportSheet Is Nothing Then Exit Sub
 
                 Dim clsPanelHeader As SmartPanel = GetCurrentPanelHeader()
@@ -159,7 +159,7 @@ Partial Public Class PowerWindow
 
                 If objResult Is Nothing Then Exit Sub
 
-                Dim clsReportSheet As CVReportSheet = GetCurrentReportSheet()
+                Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
                 If clsReportSheet Is Nothing Then Exit Sub
 
                 Dim clsPanelHeader As SmartPanel = GetCurrentPanelHeader()
@@ -185,7 +185,7 @@ Partial Public Class PowerWindow
         Dim objMultiReport As CVMultiReport
 
         clsPanelHeader = GetCurrentPanelHeader()
-        clsReportSheet = GetCurrentReportSheet()
+        clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
@@ -206,7 +206,7 @@ Partial Public Class PowerWindow
         Dim objMultiReport As CVMultiReport
 
         clsPanelHeader = GetCurrentPanelHeader()
-        clsReportSheet = GetCurrentReportSheet()
+        clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
@@ -232,7 +232,7 @@ Partial Public Class PowerWindow
         Dim objMultiReport As CVMultiReport
 
         clsPanelHeader = GetCurrentPanelHeader()
-        clsReportSheet = GetCurrentReportSheet()
+        clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
