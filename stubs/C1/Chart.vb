@@ -487,16 +487,6 @@ Namespace C1.Win.C1Chart
                 mValues = DirectCast(values, IEnumerable).Cast(Of Object)().ToArray()
             End If
         End Sub
-        Public Function CopyDataOut() As Object
-            Return mValues.Clone()
-        End Function
-        Public Function CopyDataOut(type As Type) As Array
-            Dim a = Array.CreateInstance(type, mValues.Length)
-            For i = 0 To mValues.Length - 1
-                a.SetValue(Convert.ChangeType(mValues(i), type), i)
-            Next
-            Return a
-        End Function
         Public Property Length As Integer
             Get
                 Return mValues.Length
@@ -534,10 +524,8 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Y As New ChartDataArray()
         Public ReadOnly Property Y1 As New ChartDataArray()
         Public ReadOnly Property Y2 As New ChartDataArray()
-        Public ReadOnly Property Y3 As New ChartDataArray()
         Public ReadOnly Property Z As New ChartDataArray()
         Public Property Label As String = ""
-        Public Property LegendEntry As Boolean = True
         Public Property Display As SeriesDisplayEnum
         Public Property Tag As Object
         Public Property TooltipText As String
@@ -579,9 +567,6 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property SeriesList As New ChartDataSeriesCollection()
         Public ReadOnly Property Highlight As New ChartDataHighlight()
         Public ReadOnly Property Hole As Object
-        Public Property FunctionsList As Object
-        Public Property PointStylesList As Object
-        Public Property TrendsList As Object
     End Class
 
     Public Class BarProperties
@@ -599,7 +584,6 @@ Namespace C1.Win.C1Chart
         Public Property OtherOffset As Integer
         Public Property Start As Integer
         Public Property Thickness As Integer
-        Public Property OtherThreshold As Double
         Public Property ThresholdValue As Double
         Public Property Clockwise As Boolean = True
     End Class
@@ -620,7 +604,6 @@ Namespace C1.Win.C1Chart
         Public Property MinimumSize As Integer = 5
         Public Property MaximumSize As Integer = 20
         Public Property Method As BubbleMethodEnum
-        Public Property EncodingMethod As BubbleMethodEnum
     End Class
 
     Public Class VisualEffectsData
@@ -744,7 +727,6 @@ Namespace C1.Win.C1Chart
     Public Class ValueLabel
         Public Property Text As String = ""
         Public Property NumericValue As Double
-        Public Property DateTimeValue As Date
         Public Property Appearance As Integer
         Public Property Color As Color = Color.Black
         Public Property Visible As Boolean = True
@@ -769,8 +751,6 @@ Namespace C1.Win.C1Chart
         Public Property BackColor As Color
         Public Property HatchStyle As HatchStyleEnum = HatchStyleEnum.None
         Public Property PatternStyle As Integer
-        Public Property NearExtent As Double
-        Public Property FarExtent As Double
         Public Property Shape As Integer
     End Class
 
@@ -789,7 +769,6 @@ Namespace C1.Win.C1Chart
         Public Property Pattern As LinePatternEnum = LinePatternEnum.Solid
         Public Property Thickness As Integer = 1
         Public Property Spacing As Double
-        Public Property AutoSpace As Boolean = True
     End Class
 
     Public Class AxisScrollBar
@@ -815,7 +794,6 @@ Namespace C1.Win.C1Chart
         Public Property OnTop As Boolean
         Public Property Thickness As Integer = 1
         Public Property IsLogarithmic As Boolean
-        Public Property LogBase As Double = 10
         Public Property AnnoFormat As FormatEnum
         Public Property AnnoFormatString As String = ""
         Public Property AnnoMethod As AnnotationMethodEnum
@@ -844,7 +822,6 @@ Namespace C1.Win.C1Chart
         Public Property AutoMinor As Boolean = True
         Public Property AutoOrigin As Boolean = True
         Public Property UnitMajor As Double
-        Public Property UnitMinor As Double
         Public Property FormatY As String
         Public ReadOnly Property GridMajor As New AxisGrid()
         Public ReadOnly Property GridMinor As New AxisGrid()
@@ -879,11 +856,6 @@ Namespace C1.Win.C1Chart
                 AutoOrigin = False
             End Set
         End Property
-        ''' <summary>Sets the range at once.</summary>
-        Public Sub SetMinMax(min As Double, max As Double)
-            Me.Min = min
-            Me.Max = max
-        End Sub
         ''' <summary>The range drawn: the set bounds, else those of the data.</summary>
         Friend Function Range(dataMin As Double, dataMax As Double) As Tuple(Of Double, Double)
             Dim lo = If(AutoMin, dataMin, mMin), hi = If(AutoMax, dataMax, mMax)
@@ -1032,7 +1004,6 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Style As New Style()
         Public ReadOnly Property PropBag As New PropBag()
         Public Property ColorGeneration As ColorGeneration
-        Public Property UseGrayscale As Boolean
         Public Property ToolTip As ToolTip
 
         Friend Class PlottedPoint
@@ -1136,7 +1107,7 @@ Namespace C1.Win.C1Chart
                     Dim gi = ChartGroups.ChartGroupsCollection.IndexOf(gr)
                     For si = 0 To gr.ChartData.SeriesList.Count - 1
                         Dim s = gr.ChartData.SeriesList(si)
-                        If Not s.LegendEntry OrElse s.Display = SeriesDisplayEnum.Exclude Then Continue For
+                        If s.Display = SeriesDisplayEnum.Exclude Then Continue For
                         Dim row As New Rectangle(mLegendRect.Left, y, w, 16)
                         Using b As New SolidBrush(SeriesColor(s, si))
                             g.FillRectangle(b, row.Left, row.Top + 3, 10, 10)

@@ -27,11 +27,10 @@ Namespace C1.Win.C1Command
         VS2010
     End Enum
 
+    ''' <summary>Where the tabs sit; the values are those of TabAlignment, so either can be given to Alignment.</summary>
     Public Enum TabAlignEnum
-        TopLeft
-        TopCenter
-        MiddleLeft
-        BottomCenter
+        BottomCenter = TabAlignment.Bottom
+        MiddleLeft = TabAlignment.Left
     End Enum
 
     Public Enum TabSizeModeEnum
@@ -76,9 +75,7 @@ Namespace C1.Win.C1Command
     Public Class SelectedIndexChangingEventArgs
         Inherits CancelEventArgs
         Public ReadOnly Property NewIndex As Integer
-        Public ReadOnly Property OldIndex As Integer
-        Public Sub New(oldIndex As Integer, newIndex As Integer)
-            Me.OldIndex = oldIndex
+        Public Sub New(newIndex As Integer)
             Me.NewIndex = newIndex
         End Sub
     End Class
@@ -104,6 +101,12 @@ Namespace C1.Win.C1Command
         End Property
         Public Sub Add(page As C1DockingTabPage)
             mOwner.TabPages.Add(page)
+        End Sub
+        ''' <summary>Adds the pages that the tab doesn't hold yet.</summary>
+        Public Sub AddRange(pages As C1DockingTabPage())
+            For Each p In pages
+                If Not mOwner.TabPages.Contains(p) Then mOwner.TabPages.Add(p)
+            Next
         End Sub
         Public Sub Insert(index As Integer, page As C1DockingTabPage)
             mOwner.TabPages.Insert(index, page)
@@ -152,7 +155,7 @@ Namespace C1.Win.C1Command
         End Sub
 
         Protected Overrides Sub OnSelecting(e As TabControlCancelEventArgs)
-            Dim args As New SelectedIndexChangingEventArgs(SelectedIndex, e.TabPageIndex)
+            Dim args As New SelectedIndexChangingEventArgs(e.TabPageIndex)
             RaiseEvent SelectedIndexChanging(Me, args)
             e.Cancel = args.Cancel
             MyBase.OnSelecting(e)
@@ -168,7 +171,7 @@ Namespace C1.Win.C1Command
         End Sub
 
         ''' <summary>Closes a page as the user's close button does: TabPageClosing may cancel it.</summary>
-        Public Sub CloseTab(page As C1DockingTabPage)
+        Private Sub CloseTab(page As C1DockingTabPage)
             If page Is Nothing Then Return
             Dim args As New TabPageCancelEventArgs(page)
             RaiseEvent TabPageClosing(Me, args)
@@ -177,6 +180,53 @@ Namespace C1.Win.C1Command
             RaiseEvent TabPageClosed(Me, New TabPageEventArgs(page))
             If Not KeepClosedPages Then page.Dispose()
         End Sub
+
+        ''' <summary>True while pages are added in a batch: the tab lays itself out once when it is set back.</summary>
+        Public Property LayoutSuspeded As Boolean
+            Get
+                Return mLayoutSuspended
+            End Get
+            Set(value As Boolean)
+                If value = mLayoutSuspended Then Return
+                mLayoutSuspended = value
+                If value Then SuspendLayout() Else ResumeLayout(True)
+            End Set
+        End Property
+        Private mLayoutSuspended As Boolean
+
+        Public ReadOnly Property ActiveTab As C1DockingTabPage
+            Get
+                Return SelectedTab
+            End Get
+        End Property
+
+        Public Function IsActiveTab(page As C1DockingTabPage) As Boolean
+            Return page IsNot Nothing AndAlso page Is SelectedTab
+        End Function
+
+        ''' <summary>How the selected tab looks; its back color colors the selected page.</summary>
+        Public ReadOnly Property ActiveTabStyle As New ActiveTabLook(Me)
+
+        Public Class ActiveTabLook
+            Private ReadOnly mTab As C1DockingTab
+            Private mBackColor As Color = Color.Empty
+            Friend Sub New(tab As C1DockingTab)
+                mTab = tab
+                AddHandler tab.SelectedIndexChanged, Sub(s, e) Apply()
+            End Sub
+            Public Property TabBackColor As Color
+                Get
+                    Return mBackColor
+                End Get
+                Set(value As Color)
+                    mBackColor = value
+                    Apply()
+                End Set
+            End Property
+            Private Sub Apply()
+                If Not mBackColor.IsEmpty AndAlso mTab.SelectedTab IsNot Nothing Then mTab.SelectedTab.BackColor = mBackColor
+            End Sub
+        End Class
 
         Public Shadows Property SelectedTab As C1DockingTabPage
             Get
@@ -187,20 +237,10 @@ Namespace C1.Win.C1Command
             End Set
         End Property
 
-        Public Shadows Property Alignment As TabAlignment
-            Get
-                Return MyBase.Alignment
-            End Get
-            Set(value As TabAlignment)
-                MyBase.Alignment = value
-            End Set
-        End Property
-
         Public Property TabsSpacing As Integer
         Public Property TabAreaSpacing As Integer
         Public Property TabStyle As TabStyleEnum
         Public Property TabSizeMode As TabSizeModeEnum
-        Public Property TabAlign As TabAlignEnum
         Public Property CanMoveTabs As Boolean
         Public Property CanAutoHide As Boolean
         Public Property CanCloseTabs As Boolean
@@ -210,20 +250,35 @@ Namespace C1.Win.C1Command
         Public Property ShowSingleTab As Boolean = True
         Public Property ShowTabList As Boolean
         Public Property ShowTabs As Boolean = True
-        Public Property AllowResize As Boolean
-        Public Property AllowClose As Boolean
         Public Property AutoHiding As Boolean
         Public Property BorderStyle As BorderStyle
         Public Property VisualStyle As VisualStyle
         Public Property VisualStyleBase As VisualStyle
-        Public Property Guid As Guid
+        Public Property Guid As String
+        Public Property AllowResize As Boolean
+        Public Property AllowClose As Boolean
         Public Property DockingStyle As DockingStyle
     End Class
 
     ''' <summary>A page of a docking tab.</summary>
     Public Class C1DockingTabPage
         Inherits TabPage
+        ''' <summary>The control the page shows (its first child); setting it fills the page with that control.</summary>
+        Public Property Control As Control
+            Get
+                Return If(Controls.Count > 0, Controls(0), Nothing)
+            End Get
+            Set(value As Control)
+                Controls.Clear()
+                If value IsNot Nothing Then
+                    value.Dock = DockStyle.Fill
+                    Controls.Add(value)
+                End If
+            End Set
+        End Property
         Public Property CaptionText As String
+        Public Property Antialiasing As Boolean
+        Public Property Guid As String
         Public Property CaptionVisible As Boolean
         Public Property TabCaption As String
             Get
@@ -240,7 +295,6 @@ Namespace C1.Win.C1Command
         End Property
         Public Property TabBackColor As Color
         Public Property Image As Image
-        Public Property ToolTipText2 As String
         Public Shadows Property ToolTipText As String
             Get
                 Return MyBase.ToolTipText
@@ -301,10 +355,6 @@ Namespace C1.Win.C1Command
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
         Public Property Id As Integer
-        Public Property AutoDockBottom As Boolean
-        Public Property AutoDockLeft As Boolean
-        Public Property AutoDockRight As Boolean
-        Public Property AutoDockTop As Boolean
         Public Property AllowFloat As Boolean
         Public Property DockingStyle As DockingStyle
     End Class

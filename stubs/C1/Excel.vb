@@ -91,16 +91,11 @@ Namespace C1.C1Excel
                 Case Else : Return "0" & dec(If(digits < 0, 6, digits)) & "E+00"
             End Select
         End Function
-
-        Public Shared Function FormatXLToDotNet(fmt As String) As String
-            Return fmt
-        End Function
     End Class
 
     Public Class XLCell
         Public Property Value As Object
         Public Property Style As XLStyle
-        Public Property Hyperlink As String
         Public Property Comment As String
         Public Property Formula As String
     End Class

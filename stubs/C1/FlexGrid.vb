@@ -1287,10 +1287,8 @@ Namespace C1.Win.C1FlexGrid
 
     Public Class RangeEventArgs
         Inherits CancelEventArgs
-        Public ReadOnly Property OldRange As CellRange
         Public ReadOnly Property NewRange As CellRange
-        Public Sub New(oldRange As CellRange, newRange As CellRange)
-            Me.OldRange = oldRange
+        Public Sub New(newRange As CellRange)
             Me.NewRange = newRange
         End Sub
     End Class
@@ -1385,28 +1383,13 @@ Namespace C1.Win.C1FlexGrid
         Public ReadOnly Property Tree As GridTree
 
         Public Event OwnerDrawCell As OwnerDrawCellEventHandler
-        Public Event BeforeRowColChange As RangeEventHandler
-        Public Event AfterRowColChange As RangeEventHandler
-        Public Event BeforeSelChange As RangeEventHandler
-        Public Event AfterSelChange As RangeEventHandler
-        Public Event SelChange As EventHandler
-        Public Event EnterCell As EventHandler
-        Public Event LeaveCell As EventHandler
         Public Event MouseEnterCell As RowColEventHandler
         Public Event MouseLeaveCell As RowColEventHandler
         Public Event BeforeEdit As RowColEventHandler
         Public Event StartEdit As RowColEventHandler
-        Public Event ValidateEdit As RowColEventHandler
-        Public Event AfterEdit As RowColEventHandler
         Public Event CellChanged As RowColEventHandler
-        Public Event BeforeResizeColumn As RowColEventHandler
-        Public Event AfterResizeColumn As RowColEventHandler
-        Public Event BeforeResizeRow As RowColEventHandler
-        Public Event AfterResizeRow As RowColEventHandler
         Public Event BeforeSort As SortColEventHandler
         Public Event AfterSort As SortColEventHandler
-        Public Event BeforeCollapse As RowColEventHandler
-        Public Event AfterCollapse As RowColEventHandler
 
         Private mRow As Integer = -1, mCol As Integer = -1, mRowSel As Integer = -1, mColSel As Integer = -1
         Private mUpdating As Integer
@@ -1448,11 +1431,8 @@ Namespace C1.Win.C1FlexGrid
         Public Property ShowCursor As Boolean
         Public Property ShowCellLabels As Boolean
         Public Property SubtotalPosition As SubtotalPositionEnum = SubtotalPositionEnum.BelowData
-        Public Property KeyActionEnter As Integer
-        Public Property KeyActionTab As Integer
         Public Property Redraw As Boolean = True
         Public Property VisualStyle As Integer
-        Public Property UseCompatibleTextRendering As Boolean
 
         Private mBorderStyle As Util.BaseControls.BorderStyleEnum = Util.BaseControls.BorderStyleEnum.Fixed3D
         Public Shadows Property BorderStyle As Util.BaseControls.BorderStyleEnum
@@ -1677,15 +1657,6 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property RowSel As Integer
-            Get
-                Return mRowSel
-            End Get
-            Set(value As Integer)
-                [Select](mRow, mCol, value, mColSel)
-            End Set
-        End Property
-
         Public Property ColSel As Integer
             Get
                 Return mColSel
@@ -1721,30 +1692,14 @@ Namespace C1.Win.C1FlexGrid
                 Case SelectionModeEnum.Cell
                     rowSel = row : colSel = col
             End Select
-            Dim oldRange = Selection
             Dim newRange As New CellRange(Me, row, col, rowSel, colSel)
-            Dim cellChanges = row <> mRow OrElse col <> mCol
-            If cellChanges Then
-                Dim e As New RangeEventArgs(oldRange, newRange)
-                RaiseEvent BeforeRowColChange(Me, e)
-                If e.Cancel Then Return
-                If mRow >= 0 Then RaiseEvent LeaveCell(Me, EventArgs.Empty)
-            End If
-            Dim se As New RangeEventArgs(oldRange, newRange)
-            RaiseEvent BeforeSelChange(Me, se)
-            If se.Cancel Then Return
             mRow = row : mCol = col : mRowSel = rowSel : mColSel = colSel
             Invalidate()
-            If cellChanges Then
-                RaiseEvent AfterRowColChange(Me, New RangeEventArgs(oldRange, newRange))
-                RaiseEvent EnterCell(Me, EventArgs.Empty)
-            End If
-            OnAfterSelChange(New RangeEventArgs(oldRange, newRange))
-            RaiseEvent SelChange(Me, EventArgs.Empty)
+            OnAfterSelChange(New RangeEventArgs(newRange))
         End Sub
 
+        ''' <summary>Called after the selection changed; subclasses follow the selection here.</summary>
         Protected Overridable Sub OnAfterSelChange(e As RangeEventArgs)
-            RaiseEvent AfterSelChange(Me, e)
         End Sub
 
         ''' <summary>The form the grid is on.</summary>
@@ -1801,12 +1756,8 @@ Namespace C1.Win.C1FlexGrid
             Return New Rectangle(ColLeft(col), RowTop(row), ColWidth(col), Rows(row).HeightDisplay)
         End Function
 
-        Public Function GetCellRect(row As Integer, col As Integer, show As Boolean) As Rectangle
-            If show Then ShowCell(row, col)
-            Return GetCellRect(row, col)
-        End Function
-
-        Public Sub ShowCell(row As Integer, col As Integer)
+        ''' <summary>Scrolls the cell into view.</summary>
+        Private Sub ShowCell(row As Integer, col As Integer)
             Dim rc = GetCellRect(row, col)
             Dim p = AutoScrollPosition
             Dim x = -p.X, y = -p.Y
@@ -2195,20 +2146,13 @@ Namespace C1.Win.C1FlexGrid
             EndEdit()
             Dim edge = NearColumnEdge(e)
             If edge >= 0 AndAlso e.Button = MouseButtons.Left Then
-                Dim re As New RowColEventArgs(-1, edge)
-                RaiseEvent BeforeResizeColumn(Me, re)
-                If Not re.Cancel Then mResizeCol = edge : mResizeStart = e.X
+                mResizeCol = edge : mResizeStart = e.X
             Else
                 Dim hit = HitTest(e.X, e.Y)
                 If hit.Row >= 0 AndAlso hit.Column >= 0 Then
                     If Rows(hit.Row).IsNode AndAlso hit.Column = Tree.Column Then
                         Dim n = Rows(hit.Row).Node
-                        Dim ce As New RowColEventArgs(hit.Row, hit.Column)
-                        RaiseEvent BeforeCollapse(Me, ce)
-                        If Not ce.Cancel Then
-                            n.Collapsed = Not n.Collapsed
-                            RaiseEvent AfterCollapse(Me, ce)
-                        End If
+                        n.Collapsed = Not n.Collapsed
                     End If
                     If hit.Row < Rows.Fixed AndAlso hit.Column >= Cols.Fixed AndAlso AllowSorting <> AllowSortingEnum.None AndAlso e.Button = MouseButtons.Left Then
                         Sort(If(Cols(hit.Column).Sort = SortFlags.Ascending, SortFlags.Descending, SortFlags.Ascending), hit.Column)
@@ -2225,10 +2169,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
-            If mResizeCol >= 0 Then
-                RaiseEvent AfterResizeColumn(Me, New RowColEventArgs(-1, mResizeCol))
-                mResizeCol = -1
-            End If
+            mResizeCol = -1
             MyBase.OnMouseUp(e)
         End Sub
 
@@ -2302,20 +2243,16 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
-        ''' <summary>Commits the open editor: ValidateEdit may refuse, then the cell takes the text and AfterEdit follows.</summary>
         Public Function FinishEditing() As Boolean
             EndEdit()
             Return True
         End Function
 
+        ''' <summary>Commits the open editor: the cell takes its text.</summary>
         Private Sub EndEdit()
             If mEditor Is Nothing OrElse Not mEditor.Visible Then Return
-            Dim v As New RowColEventArgs(mEditRow, mEditCol)
-            RaiseEvent ValidateEdit(Me, v)
             mEditor.Visible = False
-            If v.Cancel Then Return
             SetData(mEditRow, mEditCol, mEditor.Text)
-            RaiseEvent AfterEdit(Me, New RowColEventArgs(mEditRow, mEditCol))
             Focus()
         End Sub
     End Class

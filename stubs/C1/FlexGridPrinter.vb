@@ -8,8 +8,6 @@ Namespace C1.Win.C1FlexGrid
     Public Class C1FlexGridPrintInfo
         Public Property PageHeader As String = ""
         Public Property PageFooter As String = "Page [PageNo] of [PageCount]"
-        Public Property RepeatFixedRows As Boolean = True
-        Public Property ShowHighlight As Boolean
         Public Property Font As Font
     End Class
 

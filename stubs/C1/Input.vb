@@ -46,7 +46,6 @@ Namespace C1.Win.C1Input
         Public Property BackColor As Color
         Public Property VisualStyle As VisualStyle
         Public Property VisualStyleBaseStyle As VisualStyle
-        Public Property FormatOnClose As String
         Public Property [Readonly] As Boolean
     End Class
 

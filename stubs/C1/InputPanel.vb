@@ -396,15 +396,12 @@ Namespace C1.Win.C1InputPanel
     Public Class InputComboBox
         Inherits InputComponent
         Public Event SelectedIndexChanged As EventHandler
-        Public Event SelectedItemChanged As EventHandler
-        Public Event ChangeCommitted As EventHandler
         Public ReadOnly Property Items As InputComponentCollection
         Private mPrevious As InputOption
         Public Sub New()
             MyBase.New(New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDown})
             Items = New InputComponentCollection(AddressOf FillList)
             AddHandler Combo.SelectedIndexChanged, AddressOf OnSelectedIndexChanged
-            AddHandler Combo.SelectionChangeCommitted, Sub(s, e) RaiseEvent ChangeCommitted(Me, e)
         End Sub
         Private ReadOnly Property Combo As ComboBox
             Get
@@ -429,7 +426,6 @@ Namespace C1.Win.C1InputPanel
             End If
             mPrevious = now
             RaiseEvent SelectedIndexChanged(Me, e)
-            RaiseEvent SelectedItemChanged(Me, e)
         End Sub
         Friend Property SelectedOption As InputOption
             Get
@@ -517,14 +513,6 @@ Namespace C1.Win.C1InputPanel
             End Get
             Set(value As CheckState)
                 Box.CheckState = value
-            End Set
-        End Property
-        Public Property ThreeState As Boolean
-            Get
-                Return Box.ThreeState
-            End Get
-            Set(value As Boolean)
-                Box.ThreeState = value
             End Set
         End Property
     End Class

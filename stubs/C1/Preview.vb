@@ -145,20 +145,12 @@ Namespace C1.C1Preview
         Public Property AlignVert As ImageAlignVertEnum
         Public Property BestFit As Boolean
         Public Property KeepAspectRatio As Boolean = True
-        Public Property StretchHorz As Boolean
-        Public Property StretchVert As Boolean
-        Public Property TileHorz As Boolean
-        Public Property TileVert As Boolean
         Public Sub New()
         End Sub
         Public Sub New(alignHorz As ImageAlignHorzEnum, alignVert As ImageAlignVertEnum, stretchHorz As Boolean, stretchVert As Boolean, keepAspectRatio As Boolean, tileHorz As Boolean, tileVert As Boolean)
             Me.AlignHorz = alignHorz
             Me.AlignVert = alignVert
-            Me.StretchHorz = stretchHorz
-            Me.StretchVert = stretchVert
             Me.KeepAspectRatio = keepAspectRatio
-            Me.TileHorz = tileHorz
-            Me.TileVert = tileVert
         End Sub
     End Class
 
@@ -232,7 +224,7 @@ Namespace C1.C1Preview
 
     Public Class RenderFragment
         Public ReadOnly Property Children As New List(Of RenderFragment)
-        Public Property RenderObject As RenderObject
+        Friend RenderObject As RenderObject
     End Class
 
     Public Class RenderTableFragment
@@ -365,8 +357,6 @@ Namespace C1.C1Preview
     Public Class PageLayouts
         Public Property [Default] As New PageLayout()
         Public Property FirstPage As PageLayout
-        Public Property EvenPages As PageLayout
-        Public Property OddPages As PageLayout
     End Class
 
     Public Class DocumentInfo
@@ -386,7 +376,6 @@ Namespace C1.C1Preview
         Inherits EventArgs
         Public ReadOnly Property Complete As Double
         Public Property Cancel As Boolean
-        Public ReadOnly Property CanCancel As Boolean = True
         Public Sub New(complete As Double)
             Me.Complete = complete
         End Sub
@@ -431,7 +420,6 @@ Namespace C1.C1Preview
         Private mPrintIndex As Integer
 
         Public Event DocumentStarting As EventHandler
-        Public Event DocumentEnded As EventHandler
         Public Event LongOperation As LongOperationEventHandler
 
         Public Property PageLayout As PageLayout
@@ -459,7 +447,6 @@ Namespace C1.C1Preview
         Public Sub EndDoc()
             mGenerating = False
             Paginate()
-            RaiseEvent DocumentEnded(Me, EventArgs.Empty)
         End Sub
 
         Public Sub Generate()
@@ -477,10 +464,6 @@ Namespace C1.C1Preview
         Public Sub RenderBlock(obj As RenderObject)
             obj.Document = Me
             Body.Children.Add(obj)
-        End Sub
-
-        Public Sub RenderBlockText(text As String)
-            RenderBlock(New RenderText(text))
         End Sub
 
         Public Sub RenderBlockImage(image As Image, width As Unit, height As Unit, align As ImageAlign)

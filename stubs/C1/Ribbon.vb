@@ -436,6 +436,7 @@ Namespace C1.Win.C1Ribbon
             End Get
         End Property
         Public Property WideDropDown As Boolean
+        Public Property DefaultButton As RibbonItem
         Public ReadOnly Property DropDownItems As RibbonItemCollection
             Get
                 Return Items
@@ -479,7 +480,6 @@ Namespace C1.Win.C1Ribbon
         End Property
         Public Property WideRightPane As Boolean
         Public ReadOnly Property RightPaneItems As New RibbonItemCollection(Nothing)
-        Public ReadOnly Property BottomPaneItems As New RibbonItemCollection(Nothing)
     End Class
 
     ''' <summary>A ribbon item that shows several items side by side (tool bar, toggle group, quick access bar).</summary>
@@ -526,7 +526,6 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonItem
         Public Event SelectedIndexChanged As EventHandler
         Public Event ComboItemChanged As EventHandler
-        Public Event ChangeCommitted As EventHandler
         Public Event TextChanged As EventHandler
         Public ReadOnly Property Items As RibbonItemCollection
         Private mStyle As RibbonComboBoxStyle
@@ -537,7 +536,6 @@ Namespace C1.Win.C1Ribbon
                                                        RaiseEvent SelectedIndexChanged(Me, e)
                                                        RaiseEvent ComboItemChanged(Me, e)
                                                    End Sub
-            AddHandler Combo.ComboBox.SelectionChangeCommitted, Sub(s, e) RaiseEvent ChangeCommitted(Me, e)
             AddHandler Combo.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
         End Sub
         Friend ReadOnly Property Combo As ToolStripComboBox
@@ -593,6 +591,17 @@ Namespace C1.Win.C1Ribbon
                 Combo.Width = value
             End Set
         End Property
+        Public Property ListWidth As Integer
+            Get
+                Return Combo.DropDownWidth
+            End Get
+            Set(value As Integer)
+                Combo.DropDownWidth = Math.Max(1, value)
+            End Set
+        End Property
+        Public Property TextAlign As StringAlignment
+        Public Property TextSpacing As Integer
+        Public Property ThemeName As String
         Public Property DropDownStyle As RibbonComboBoxStyle
             Get
                 Return ComboBoxStyle
@@ -662,15 +671,11 @@ Namespace C1.Win.C1Ribbon
     Public Class RibbonTextBox
         Inherits RibbonItem
         Public Event TextChanged As EventHandler
-        Public Event ChangeCommitted As EventHandler
         Public Event KeyDown As KeyEventHandler
         Public Sub New()
             MyBase.New(New ToolStripTextBox())
             AddHandler StripItem.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
-            AddHandler DirectCast(StripItem, ToolStripTextBox).KeyDown, Sub(s, e)
-                                                                            RaiseEvent KeyDown(Me, e)
-                                                                            If e.KeyCode = Keys.Enter Then RaiseEvent ChangeCommitted(Me, e)
-                                                                        End Sub
+            AddHandler DirectCast(StripItem, ToolStripTextBox).KeyDown, Sub(s, e) RaiseEvent KeyDown(Me, e)
         End Sub
         Public Property TextBoxWidth As Integer
             Get
@@ -1020,6 +1025,11 @@ Namespace C1.Win.C1Ribbon
             MyBase.Add(group)
             Return Count - 1
         End Function
+        Public Sub AddRange(groups As RibbonGroup())
+            For Each g In groups
+                MyBase.Add(g)
+            Next
+        End Sub
         Protected Overrides Sub InsertItem(index As Integer, item As RibbonGroup)
             MyBase.InsertItem(index, item)
             item.mParent = mOwner
@@ -1178,7 +1188,6 @@ Namespace C1.Win.C1Ribbon
         Public ReadOnly Property ToolTipSettings As New RibbonToolTipSettings()
         Public Event RibbonEvent As RibbonEventHandler
         Public Event SelectedTabChanged As EventHandler
-        Public Event MinimizedChanged As EventHandler
 
         Public Sub New()
             Tabs = New RibbonTabCollection(Me)
@@ -1212,15 +1221,6 @@ Namespace C1.Win.C1Ribbon
             End Set
         End Property
 
-        Public Property SelectedTabIndex As Integer
-            Get
-                Return Tabs.IndexOf(SelectedTab)
-            End Get
-            Set(value As Integer)
-                SelectedTab = Tabs(value)
-            End Set
-        End Property
-
         Private mMinimized As Boolean
         Public Property Minimized As Boolean
             Get
@@ -1229,7 +1229,6 @@ Namespace C1.Win.C1Ribbon
             Set(value As Boolean)
                 mMinimized = value
                 Height = If(value, mTabControl.ItemSize.Height + 6, 120)
-                RaiseEvent MinimizedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
