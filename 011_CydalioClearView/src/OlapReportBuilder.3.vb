@@ -52,14 +52,14 @@ Partial Public Class OlapReportBuilder
 
         ' The history is seeded only when it is empty and a pivot table already exists; otherwise
         ' it stays empty and no first step is recorded.
-        If Me.QueryHistory.Count = 0 AndAlso mvarPivotTable IsNot Nothing Then
+        If Me.PivotHistories.Count = 0 AndAlso mvarPivotTable IsNot Nothing Then
             Dim mvarHistory As New PivotHistory()
             mvarHistory.AddPanel(mvarPivotTable.GetQuery(False))
             mvarHistory.UpdateDataSources(Me.mvarDataSource)
-            Me.QueryHistory.Add(mvarHistory)
+            Me.PivotHistories.Add(mvarHistory)
             ' The index is one-based and points at the entry just added: after the first entry,
             ' Count is 1, so the index is 1.
-            mvarCurrentHistoryIndex = Me.QueryHistory.Count
+            mvarCurrentHistoryIndex = Me.PivotHistories.Count
         End If
 
         ' The flag is True only while the constructor runs.

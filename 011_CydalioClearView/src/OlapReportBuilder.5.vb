@@ -75,20 +75,20 @@ Partial Class OlapReportBuilder
             MenuShowServerFormatting.Checked = ShowServerFormatting(PivotSettings)
             UpdateData(False)
 
-            UpdateHistoryMenu(QueryHistory)
+            UpdateHistoryMenu(Me.PivotHistories)
 
             ' An initial entry is only added to an empty history, so an existing history is kept
             ' as it is.
-            If QueryHistory.Count = 0 Then
+            If Me.PivotHistories.Count = 0 Then
                 If Not ParserBuilder Is Nothing Then
                     Dim MyPivotHistory As New Cydalio.Olap.Data.PivotHistory
                     ' Stores the parser's current XML as the starting point of the history.
                     MyPivotHistory.Xml = ParserBuilder.GetXml(False)
                     MyPivotHistory.DataSourceID = mvarDataSource
-                    Me.QueryHistory.Add(MyPivotHistory)
+                    Me.PivotHistories.Add(MyPivotHistory)
                     ' The index counts from 1: after the first entry is added, Count is 1, so the
                     ' index is 1.
-                    mvarCurrentHistoryIndex = QueryHistory.Count
+                    mvarCurrentHistoryIndex = Me.PivotHistories.Count
                 End If
             End If
         Catch ex As Exception

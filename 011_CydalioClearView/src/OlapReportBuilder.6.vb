@@ -130,10 +130,10 @@ Partial Public Class OlapReportBuilder
             myHistory.Layout = Me.MyPivotTable.GetLayout(False)
             myHistory.DataSource = mvarDataSource
 
-            Me.QueryHistory.Add(myHistory)
+            Me.PivotHistories.Add(myHistory)
 
             ' The index equals the count after the add, e.g. 3 after the third entry is stored.
-            mvarCurrentHistoryIndex = Me.QueryHistory.Count
+            mvarCurrentHistoryIndex = Me.PivotHistories.Count
 
         End If
 

@@ -38,7 +38,7 @@ Partial Public Class PivotTableWindow
         If MyMeasures.Count <= 0 Then Return
 
         Dim MyMeasure As PivotMeasure = Nothing
-        Using MySelect As New DialogSelectPivotMeasure(Me.Localization)
+        Using MySelect As New DialogSelectPivotMeasure(Me.ColorSchema)
             MySelect.Initialize(Me.MainForm, MyMeasures)
             MySelect.ShowDialog(Me)
             If MySelect.HasSelection Then MyMeasure = MySelect.SelectedMeasure

@@ -111,10 +111,10 @@ Partial Public Class PowerMDXDesigner
                 ' cleared and refilled on the next call.
                 mvarPivotHistory.ParserBuilder = Me.ParserBuilder.Clone(False)
                 mvarPivotHistory.DataSource = mvarDataSource
-                Me.QueryHistory.Add(mvarPivotHistory)
+                Me.PivotHistories.Add(mvarPivotHistory)
                 ' The index is the count after adding, so it points at the newest entry as a
                 ' one-based position. After the third entry it is 3.
-                mvarCurrentHistoryIndex = Me.QueryHistory.Count
+                mvarCurrentHistoryIndex = Me.PivotHistories.Count
             End If
         End If
 

@@ -36,7 +36,7 @@ Partial Public Class PowerPanels
                     ' The cube dialog starts from the current pivot table's client, so it
                     ' opens on that pivot's connection.
                     myClient = CType(myQuery.DataSource.DataSourceClient, DataSourceClient)
-                    Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, CType(mImages, ImageList), Me.Localization)
+                    Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myDialog.ShowDialog(Me)
                         If myDialog.Confirmed AndAlso myDialog.SelectedDataSource IsNot Nothing Then
                             MyDataSource = CType(myDialog.SelectedDataSource, DataSource)
@@ -55,7 +55,7 @@ Partial Public Class PowerPanels
                     ' The SQL form is seeded the same way, from the current pivot table's
                     ' client.
                     myClient = CType(mySourceQuery.DataSource.DataSourceClient, DataSourceClient)
-                    Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, CType(mImages, ImageList), Me.Localization)
+                    Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myConnection.ShowDialog(Me)
                         If myConnection.Confirmed AndAlso myConnection.SelectedDataSource IsNot Nothing Then
                             MyDataSource = CType(myConnection.SelectedDataSource, DataSource)
@@ -81,7 +81,7 @@ Partial Public Class PowerPanels
         Dim myPivotParameter As PivotParameter = CType(myButton.Tag, PivotParameter)
         Dim myOK As Boolean = False
 
-        Using myDialog As New DialogParameter(myPivotParameter, Me.Localization)
+        Using myDialog As New DialogParameter(myPivotParameter, Me.ColorSchema)
             ' The handler is attached before ShowDialog so the modal dialog can ask for a new
             ' source while open. The dialog is disposed at End Using, which releases it.
             AddHandler myDialog.OnNewDataSource, AddressOf OnParameterNewDataSource

@@ -316,7 +316,7 @@ Partial Public Class PowerPanels
 
         End Select
 
-        fRename = New DialogRename(Me.Localization, lsOldName, Nothing)
+        fRename = New DialogRename(Me.ColorSchema, lsOldName, Nothing)
         ' The Finally disposes the dialog even if ShowDialog throws.
         Try
             fRename.ShowDialog(Me)

@@ -126,7 +126,7 @@ Partial Public Class PowerPanels
 
 		Dim ItemDrop As DialogSelectPivotMeasure
 		Dim Measure As PivotMeasure = Nothing
-		ItemDrop = New DialogSelectPivotMeasure(Me.Localization)
+		ItemDrop = New DialogSelectPivotMeasure(Me.ColorSchema)
 		Try
 			ItemDrop.Initialize(Me.ImageList, Measures)
 			ItemDrop.Start(Me)
