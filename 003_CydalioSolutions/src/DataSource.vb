@@ -43,6 +43,40 @@ Partial Public Class DataSource
     mvarDataSourceClient = MyClient
 
   End Sub
+
+  ''' <summary>
+  ''' An Analysis Services data source on one cube, with its ID and connection string.
+  ''' </summary>
+  Public Sub New(ByVal MyClient As DataSourceClient, ByVal MyDisplayName As String, ByVal MyDataSourceID As String, ByVal MyServerName As String, ByVal MyDatabaseName As String, ByVal MyCubeName As String, ByVal MyConnectionString As String)
+    Me.New(MyClient)
+    mvarDisplayName = MyDisplayName
+    mvarDataSourceID = MyDataSourceID
+    mvarServerName = MyServerName
+    mvarDatabaseName = MyDatabaseName
+    mvarCubeName = MyCubeName
+    mvarConnectionString = MyConnectionString
+    mvarType = DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER
+  End Sub
+
+  ''' <summary>
+  ''' A data source of a DataSourceType on a server and database, with integrated security.
+  ''' </summary>
+  Public Sub New(ByVal MyClient As DataSourceClient, ByVal MyDisplayName As String, ByVal MyServerName As String, ByVal MyDatabaseName As String, ByVal MyCubeName As String, ByVal MyType As String)
+    Me.New(MyClient, MyDisplayName, MyServerName, MyDatabaseName, MyCubeName, MyType, String.Empty, String.Empty)
+  End Sub
+
+  ''' <summary>
+  ''' A data source of a DataSourceType on a server and database, signing in with a user name
+  ''' and password.
+  ''' </summary>
+  Public Sub New(ByVal MyClient As DataSourceClient, ByVal MyDisplayName As String, ByVal MyServerName As String, ByVal MyDatabaseName As String, ByVal MyCubeName As String, ByVal MyType As String, ByVal MyUserName As String, ByVal MyPassword As String)
+    Me.New(MyClient, MyUserName, MyPassword)
+    mvarDisplayName = MyDisplayName
+    mvarServerName = MyServerName
+    mvarDatabaseName = MyDatabaseName
+    mvarCubeName = MyCubeName
+    mvarType = MyType
+  End Sub
 #End Region
 
 #Region " Public functions "
@@ -118,7 +152,7 @@ Partial Public Class DataSource
 #End Region
 
 #Region " Public properties "
-  Private Property DataSourceID() As String Implements IDataSource.DataSourceID
+  Public Property DataSourceID() As String Implements IDataSource.DataSourceID
     Get
       ' The ID is created lazily on first read and then stays fixed.
       If String.IsNullOrEmpty(mvarDataSourceID) Then

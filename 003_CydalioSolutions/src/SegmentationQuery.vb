@@ -531,7 +531,7 @@ Public Class SegmentationQuery
         End Set
     End Property
 
-    Public Property DataSourceID() As String Implements IPivotConnection.DataSourceID
+    Public Property DataSourceID() As String Implements Olap.Data.IPivotConnection.DataSourceID
         Get
             Return XMLHelper.ParseCDataSection(Me.ConnectionNode, "DataSourceID")
         End Get
