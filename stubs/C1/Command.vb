@@ -295,14 +295,6 @@ Namespace C1.Win.C1Command
         End Property
         Public Property TabBackColor As Color
         Public Property Image As Image
-        Public Shadows Property ToolTipText As String
-            Get
-                Return MyBase.ToolTipText
-            End Get
-            Set(value As String)
-                MyBase.ToolTipText = value
-            End Set
-        End Property
 
         ''' <summary>Shows or hides the page's tab (a hidden page leaves its tab control and keeps its place).</summary>
         Private mOwner As TabControl

@@ -319,7 +319,7 @@ Namespace C1.Win.C1FlexGrid
 
         Friend Sub SetValue(key As String, value As Object)
             mValues(key) = value
-            mGrid?.Invalidate()
+            mGrid?.Repaint()
         End Sub
 
         Public ReadOnly Property Name As String
@@ -478,12 +478,12 @@ Namespace C1.Win.C1FlexGrid
             For Each kv In other.mValues
                 mValues(kv.Key) = kv.Value
             Next
-            mGrid?.Invalidate()
+            mGrid?.Repaint()
         End Sub
 
         Public Sub Clear()
             mValues.Clear()
-            mGrid?.Invalidate()
+            mGrid?.Repaint()
         End Sub
 
         Public Sub Clear(flags As StyleElementFlags)
@@ -543,7 +543,7 @@ Namespace C1.Win.C1FlexGrid
                     Return False
                 End Try
             Next
-            mGrid?.Invalidate()
+            mGrid?.Repaint()
             Return True
         End Function
 
@@ -767,7 +767,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As CellStyle)
                 mStyle = value
-                mGrid?.Invalidate()
+                mGrid?.Repaint()
             End Set
         End Property
 
@@ -884,7 +884,7 @@ Namespace C1.Win.C1FlexGrid
             Set(value As Object)
                 If col >= Cells.Count Then Resize(col + 1)
                 Cells(col) = value
-                mGrid?.Invalidate()
+                mGrid?.Repaint()
             End Set
         End Property
 
@@ -1441,7 +1441,7 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(value As Util.BaseControls.BorderStyleEnum)
                 mBorderStyle = value
-                Invalidate()
+                Repaint()
             End Set
         End Property
 
@@ -1462,11 +1462,12 @@ Namespace C1.Win.C1FlexGrid
         Friend Sub OnLayoutChanged()
             If mUpdating > 0 OrElse Rows Is Nothing OrElse Cols Is Nothing Then Return
             AutoScrollMinSize = New Size(Cols.Sum(Function(c) c.WidthDisplay), Rows.Sum(Function(r) r.HeightDisplay))
-            Invalidate()
+            Repaint()
         End Sub
 
-        Public Shadows Sub Invalidate()
-            If mUpdating = 0 Then MyBase.Invalidate()
+        ''' <summary>Repaints unless updates are suspended (BeginUpdate).</summary>
+        Friend Sub Repaint()
+            If mUpdating = 0 Then Invalidate()
         End Sub
 
         Private Sub CheckCell(row As Integer, col As Integer)
@@ -1493,7 +1494,7 @@ Namespace C1.Win.C1FlexGrid
             End If
             Rows(row).Cells(col) = value
             RaiseEvent CellChanged(Me, New RowColEventArgs(row, col))
-            Invalidate()
+            Repaint()
             Return True
         End Function
 
@@ -1545,7 +1546,7 @@ Namespace C1.Win.C1FlexGrid
         Public Sub SetCellImage(row As Integer, col As Integer, image As Image)
             CheckCell(row, col)
             Rows(row).CellImages(col) = image
-            Invalidate()
+            Repaint()
         End Sub
 
         Public Function GetCellImage(row As Integer, col As Integer) As Image
@@ -1556,7 +1557,7 @@ Namespace C1.Win.C1FlexGrid
         Public Sub SetCellStyle(row As Integer, col As Integer, style As CellStyle)
             CheckCell(row, col)
             Rows(row).CellStyles(col) = style
-            Invalidate()
+            Repaint()
         End Sub
 
         Public Sub SetCellStyle(row As Integer, col As Integer, styleName As String)
@@ -1603,12 +1604,12 @@ Namespace C1.Win.C1FlexGrid
                     ClearCell(r, c, flags)
                 Next
             Next
-            Invalidate()
+            Repaint()
         End Sub
 
         Public Sub Clear(flags As ClearFlags, row As Integer, col As Integer)
             ClearCell(row, col, flags)
-            Invalidate()
+            Repaint()
         End Sub
 
         ''' <summary>Adds a row whose cells take the tab-separated items of the text.</summary>
@@ -1694,7 +1695,7 @@ Namespace C1.Win.C1FlexGrid
             End Select
             Dim newRange As New CellRange(Me, row, col, rowSel, colSel)
             mRow = row : mCol = col : mRowSel = rowSel : mColSel = colSel
-            Invalidate()
+            Repaint()
             OnAfterSelChange(New RangeEventArgs(newRange))
         End Sub
 
@@ -1835,7 +1836,7 @@ Namespace C1.Win.C1FlexGrid
 
         Protected Overrides Sub OnScroll(se As ScrollEventArgs)
             MyBase.OnScroll(se)
-            Invalidate()
+            Repaint()
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -2034,7 +2035,7 @@ Namespace C1.Win.C1FlexGrid
             Rows.mItems.RemoveRange(Rows.Fixed, body.Count)
             Rows.mItems.AddRange(sorted)
             Cols(col1).Sort = order
-            Invalidate()
+            Repaint()
             RaiseEvent AfterSort(Me, e)
         End Sub
 

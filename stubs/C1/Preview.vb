@@ -572,6 +572,14 @@ Namespace C1.C1Preview
             e.HasMorePages = mPrintIndex < mPageSlices.Count
         End Sub
 
+        ''' <summary>Prints as part of a multi-document.</summary>
+        Friend Sub OnBeginPrintFor(e As PrintEventArgs)
+            OnBeginPrint(e)
+        End Sub
+        Friend Sub OnPrintPageFor(e As PrintPageEventArgs)
+            OnPrintPage(e)
+        End Sub
+
         ''' <summary>Draws a page: header at the top margin, the page's slices, footer at the bottom margin.</summary>
         Private Sub DrawPage(g As Graphics, index As Integer)
             Dim layout = LayoutFor(index)
@@ -656,15 +664,6 @@ Namespace C1.C1Preview
             Using dlg As New C1.Win.C1Preview.C1PrintPreviewDialog() With {.Document = Me}
                 dlg.ShowDialog()
             End Using
-        End Sub
-    End Class
-
-    Partial Public Class C1PrintDocument
-        Friend Sub OnBeginPrintFor(e As PrintEventArgs)
-            OnBeginPrint(e)
-        End Sub
-        Friend Sub OnPrintPageFor(e As PrintPageEventArgs)
-            OnPrintPage(e)
         End Sub
     End Class
 

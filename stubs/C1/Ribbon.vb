@@ -115,13 +115,13 @@ Namespace C1.Win.C1Ribbon
                 MyBase.Add(it)
             Next
         End Sub
-        Public Function IndexOf(name As String) As Integer
+        Public Overloads Function IndexOf(name As String) As Integer
             For i = 0 To Count - 1
                 If Me(i).Name = name Then Return i
             Next
             Return -1
         End Function
-        Public Shadows Function Contains(name As String) As Boolean
+        Public Overloads Function Contains(name As String) As Boolean
             Return IndexOf(name) >= 0
         End Function
         Default Public Overloads ReadOnly Property Item(name As String) As RibbonItem
