@@ -1155,6 +1155,7 @@ Namespace C1.Win.C1Chart
 
         Private Sub DrawGroup(g As Graphics, gr As ChartGroup, yAxis As Axis)
             Dim list = gr.ChartData.SeriesList.Where(Function(s) s.Display <> SeriesDisplayEnum.Exclude).ToList()
+            If list.Count = 0 Then Return
             Dim n = list.Max(Function(s) s.Y.Length)
             If n = 0 Then Return
             Dim isBar = gr.ChartType = Chart2DTypeEnum.Bar OrElse gr.ChartType = Chart2DTypeEnum.Stacked_Bar

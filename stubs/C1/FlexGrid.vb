@@ -336,7 +336,7 @@ Namespace C1.Win.C1FlexGrid
 
         Public Property Font As Font
             Get
-                Return GetValue(Of Font)("Font", If(mGrid?.Font, SystemFonts.DefaultFont))
+                Return If(GetValue(Of Font)("Font", Nothing), If(mGrid?.Font, SystemFonts.DefaultFont))
             End Get
             Set(value As Font)
                 SetValue("Font", value)
