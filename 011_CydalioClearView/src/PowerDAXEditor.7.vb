@@ -52,11 +52,11 @@ Partial Public Class PowerDAXEditor
 #Region " IColorSchema Implementation "
 
     ''' <summary>
-    ''' Assignments are ignored, and the value is always read from MainForm.
+    ''' Assignments are ignored, and the value is always read from Caller.
     ''' </summary>
     Public Property ColorSchema() As ColorSchemaEnum Implements IColorSchema.ColorSchema
         Get
-            Return Me.MainForm.ColorSchema
+            Return Me.Caller.ColorSchema
         End Get
         Set(ByVal MyValue As ColorSchemaEnum)
         End Set
@@ -68,13 +68,13 @@ Partial Public Class PowerDAXEditor
 
     Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
         Get
-            Return Me.MainForm.C1SuperTooltip
+            Return Me.Caller.C1SuperTooltip
         End Get
     End Property
 
     Public Property ShowToolTips() As Boolean Implements ISuperToolTip.ShowToolTips
         Get
-            Return Me.MainForm.ShowToolTips
+            Return Me.Caller.ShowToolTips
         End Get
         Set(ByVal value As Boolean)
         End Set
@@ -86,7 +86,7 @@ Partial Public Class PowerDAXEditor
 
     Public ReadOnly Property License() As LicenseEnum Implements ILicense.License
         Get
-            Return Me.MainForm.License
+            Return Me.Caller.License
         End Get
     End Property
 
@@ -96,19 +96,19 @@ Partial Public Class PowerDAXEditor
 
     Public ReadOnly Property ImageList32() As ImageList Implements IImageList.ImageList32
         Get
-            Return Me.MainForm.ImageList32
+            Return Me.Caller.ImageList32
         End Get
     End Property
 
     Public ReadOnly Property ImageList16() As ImageList Implements IImageList.ImageList16
         Get
-            Return Me.MainForm.ImageList16
+            Return Me.Caller.ImageList16
         End Get
     End Property
 
     Public ReadOnly Property ImageList24() As ImageList Implements IImageList.ImageList24
         Get
-            Return Me.MainForm.ImageList24
+            Return Me.Caller.ImageList24
         End Get
     End Property
 

@@ -139,7 +139,7 @@ Partial Public Class PowerMDXEditor
         Catch ex As Exception
         End Try
         ' This runs after the Try, so the cursor is restored even when an action throws.
-        UnwaitCursor(Me)
+        Me.SetCursor(Cursors.Default)
     End Sub
 
     Private Sub RNMGoto_ValueChanged(ByVal MySender As Object, ByVal e As EventArgs)
@@ -176,7 +176,7 @@ Partial Public Class PowerMDXEditor
 
     Private Sub txtFind_TextChanged(sender As Object, e As EventArgs)
         If mvarFirstPass Then Exit Sub
-        UnwaitCursor(Me)
+        Me.SetCursor(Cursors.Default)
     End Sub
 
 #End Region

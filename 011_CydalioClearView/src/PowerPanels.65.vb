@@ -27,7 +27,7 @@ Partial Public Class PowerPanels
 	''' </summary>
 	Private Sub OnMenuPageSetup(ByVal MySender As Object, ByVal e As EventArgs)
 
-		SetWaitCursor()
+		Me.SetCursor(Cursors.WaitCursor)
 
 		Try
 			Using CreatePageSetup As New PageSetupDialog
@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
 
 	Private Sub OnMenuPrintDocument(ByVal MySender As Object, ByVal e As EventArgs)
 
-		SetWaitCursor()
+		Me.SetCursor(Cursors.WaitCursor)
 
 		PrintDocument()
 
