@@ -1450,6 +1450,33 @@ Namespace C1.Win.C1FlexGrid
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
 
+        ''' <summary>The designer's column layout: "columns,fixed columns,...,Columns:" - the counts are applied.</summary>
+        Public Property ColumnInfo As String
+            Get
+                Return String.Format("{0},{1},0,0,0,100,Columns:", Cols.Count, Cols.Fixed)
+            End Get
+            Set(value As String)
+                Dim parts = If(value, "").Split(","c)
+                Dim count As Integer, fixedCount As Integer
+                If parts.Length > 1 AndAlso Integer.TryParse(parts(0), count) AndAlso Integer.TryParse(parts(1), fixedCount) Then
+                    Cols.Count = count
+                    Cols.Fixed = fixedCount
+                End If
+            End Set
+        End Property
+
+        ''' <summary>Named styles as "Name{Key:Value;...}" blocks; each block sets (or adds) that style.</summary>
+        Public Property StyleInfo As String
+            Get
+                Return String.Concat(Styles.Cast(Of CellStyle)().Select(Function(s) s.Name & "{" & s.BuildString() & "}" & vbTab))
+            End Get
+            Set(value As String)
+                For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(If(value, ""), "(\w+)\{([^}]*)\}")
+                    Styles.Add(m.Groups(1).Value).ParseString(m.Groups(2).Value)
+                Next
+            End Set
+        End Property
+
         Public Sub BeginUpdate()
             mUpdating += 1
         End Sub

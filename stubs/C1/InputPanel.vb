@@ -183,6 +183,24 @@ Namespace C1.Win.C1InputPanel
             End Set
         End Property
 
+        Public Property BackColor As Color
+            Get
+                Return Control.BackColor
+            End Get
+            Set(value As Color)
+                Control.BackColor = value
+            End Set
+        End Property
+
+        Public Property ForeColor As Color
+            Get
+                Return Control.ForeColor
+            End Get
+            Set(value As Color)
+                Control.ForeColor = value
+            End Set
+        End Property
+
         Public Property Font As Font
             Get
                 Return Control.Font
