@@ -103,6 +103,57 @@ Namespace Analysis
             Return SimulationeEnum.Simulation_ABC
         End Function
 #End Region
+#Region "Simulation settings"
+        ' The settings a segmentation copies from one simulation to another (Clone, Init, SetSimulation).
+        Public Property Name As String
+        Public Property Description As String
+        Public Property TotalEarnings As Double
+        Public Property SegmentCount As Integer
+        Public Property CapPercentage As Double
+        Public Property ConfidenceLevel As Double
+        Public Property SegReportTop As Integer
+        Public Property ReconstituteR2 As Double
+        Public Property BootstrapR2Lift As Double
+        Public Property TargetLevel As Integer
+        Public Property Flatout As Double
+        Public Property ValueDeterminent As Integer
+        Public Property CapMethod As Integer
+        Public Property HighPercentage As Double
+        Public Property TotalBudget As Double
+        Public Property LowPercentage As Double
+        Public Property Minimum As Double
+        Public Property ReportFormat As Integer
+        Public Property Maximum As Double
+        Public Property Increment As Double
+        Public Property Iterations As Integer
+        Public Property SampleSize As Integer
+        Public Property RandomSeed As Integer
+        Public Property CountTotalFound As Integer
+        Public Property ID As Integer
+        Public Property PercentageSensitivity As Double
+        Public Property AddedTargets As Integer
+        Public Property CountNotTarget As Integer
+        Public Property CountNotFound As Integer
+        Public Property CountTarget As Integer
+        Public Property FalsePositive As Integer
+        Public Property FoundSensitivity As Double
+        Public Property FoundSensitivityavg As Double
+        Public Property CountExpectedTarget As Integer
+        Public Property Sensitivity As Double
+        Public Property TopPercentTarget As Double
+        Public Property FoundTarget As Integer
+        Public Property TotalTargets As Integer
+        Public Property WarningFound As Integer
+        Public Property FailFound As Integer
+        Public Property NormalFound As Integer
+        Public Property CountFound As Integer
+        Public Property CountNotExpectedTarget As Integer
+        Public Property SensitivityEnum As Integer
+
+        Public Sub Clear()
+            Reset()
+        End Sub
+#End Region
     End Class
 
 End Namespace

@@ -23,7 +23,7 @@ Namespace Olap.Data
                 numberSum = 0
                 contributionSum = 0
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "Type")
+                aSCNode = MySourceNode.SelectSingleNode("Type")
                 ' These null and empty checks return False before InnerText is converted. Text
                 ' made only of whitespace passes them and is left to the conversion.
                 curNodeIsEmpty = aSCNode Is Nothing
@@ -40,7 +40,7 @@ Namespace Olap.Data
                 ' that the number is a defined member.
                 mvarType = CType(aSCNode.InnerText, Cydalio.Common.Analysis.SegmentationEnum)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "Simulation")
+                aSCNode = MySourceNode.SelectSingleNode("Simulation")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -60,7 +60,7 @@ Namespace Olap.Data
                 ' All ten sizes and all ten contributions must be present whatever the simulation.
                 ' A missing SegmentNumber_J rejects even a three-segment segmentation that never
                 ' uses J.
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_A")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_A")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -74,7 +74,7 @@ Namespace Olap.Data
                 ' that lies outside Integer range, throws, and the method ends with False.
                 Me.SegementationSummary.SegmentNumber_A = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_B")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_B")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -85,7 +85,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_B = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_C")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_C")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -96,7 +96,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_C = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_D")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_D")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -107,7 +107,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_D = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_E")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_E")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -118,7 +118,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_E = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_F")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_F")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -129,7 +129,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_F = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_G")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_G")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -140,7 +140,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_G = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_H")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_H")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -151,7 +151,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_H = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_I")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_I")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -162,7 +162,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentNumber_I = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentNumber_J")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentNumber_J")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -175,7 +175,7 @@ Namespace Olap.Data
 
                 ' Contributions follow the same presence and integer rules as the sizes. All ten
                 ' are read, but only those of the segments in use are summed.
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_A")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_A")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -186,7 +186,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_A = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_B")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_B")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -197,7 +197,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_B = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_C")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_C")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -208,7 +208,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_C = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_D")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_D")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -219,7 +219,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_D = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_E")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_E")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -230,7 +230,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_E = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_F")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_F")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -241,7 +241,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_F = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_G")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_G")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -252,7 +252,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_G = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_H")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_H")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -263,7 +263,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_H = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_I")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_I")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False
@@ -274,7 +274,7 @@ Namespace Olap.Data
                 End If
                 Me.SegementationSummary.SegmentContribution_I = CInt(aSCNode.InnerText)
 
-                aSCNode = XMLNodeGetChildByName(MySourceNode, "SegmentContribution_J")
+                aSCNode = MySourceNode.SelectSingleNode("SegmentContribution_J")
                 curNodeIsEmpty = aSCNode Is Nothing
                 If curNodeIsEmpty Then
                     Return False

@@ -142,16 +142,15 @@ Partial Public Class Segmentation
 
     Public ReadOnly Property ID() As String Implements ISegmentation.ID
         Get
-            ' Computed from Hash on every read rather than taken from mvarID.
-            Return CStr(Hash(False, False))
+            Return mvarID
         End Get
     End Property
 
     Public ReadOnly Property MeasureName() As String
         Get
-            ' Without a child this reads as an empty name, not an error.
-            If Not m_Child Is Nothing Then
-                Return CStr(m_Child.MeasureName)
+            ' Without a measure this reads as an empty name, not an error.
+            If Not mvarPivotMeasure Is Nothing Then
+                Return mvarPivotMeasure.Name
             Else
                 Return String.Empty
             End If
@@ -160,9 +159,9 @@ Partial Public Class Segmentation
 
     Public ReadOnly Property ParentSum() As Double Implements ISegmentation.ParentSum
         Get
-            ' With no parent the total reads as 0, so callers cannot tell a missing parent from a
+            ' With no measure the total reads as 0, so callers cannot tell a missing measure from a
             ' zero total.
-            If m_Parent Is Nothing Then Return 0# Else Return CDbl(m_Parent.Value)
+            If mvarPivotMeasure Is Nothing Then Return 0# Else Return mvarPivotMeasure.ParentSum
         End Get
     End Property
 

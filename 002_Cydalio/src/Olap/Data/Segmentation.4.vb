@@ -8,15 +8,15 @@ Partial Public Class Segmentation
     Public Sub PrepareSegmentSummary() Implements Global.Cydalio.Olap.Data.ISegmentation.PrepareSegmentSummary
 
         ' With no cells the summary is left as it was from any earlier call.
-        If Cells.Count <= 0 Then
+        If Me.SegmentationCells.Count <= 0 Then
             Exit Sub
         End If
 
         Me.SegementationSummary.Clear()
         Me.SegementationSummary.ParentSum = Me.ParentSum
 
-        For Each SegmentationCell As ISegmentationCell In Cells
-            Me.SegementationSummary.FoundSensitivity += SegmentationCell.Sensitivity
+        For Each SegmentationCell As ISegmentationCell In Me.SegmentationCells
+            Me.SegementationSummary.FoundSensitivity += SegmentationCell.Value
         Next
 
         Dim myFoundSensitivity As Double = 0.0
@@ -24,9 +24,9 @@ Partial Public Class Segmentation
 
         ' Cells are counted in the order Cells yields them, so the group sizes depend on that
         ' order.
-        For Each SegmentationCell As ISegmentationCell In Cells
+        For Each SegmentationCell As ISegmentationCell In Me.SegmentationCells
             i += 1
-            myFoundSensitivity += SegmentationCell.Sensitivity
+            myFoundSensitivity += SegmentationCell.Value
 
             ' A zero FailSensitivity stands for "fail cut not yet found" in this loop.
             If Me.SegementationSummary.FailSensitivity = 0 Then
@@ -52,7 +52,7 @@ Partial Public Class Segmentation
 
         ' Normal takes every cell past the warning cut. In the example that is 4 - 2 = 2 cells
         ' with 100 - 80 = 20 sensitivity.
-        Me.SegementationSummary.FoundNormal = Cells.Count - (Me.SegementationSummary.FoundFail + Me.SegementationSummary.FoundWarning)
+        Me.SegementationSummary.FoundNormal = Me.SegmentationCells.Count - (Me.SegementationSummary.FoundFail + Me.SegementationSummary.FoundWarning)
         Me.SegementationSummary.NormalSensitivity = Me.SegementationSummary.FoundSensitivity - (Me.SegementationSummary.FailSensitivity + Me.SegementationSummary.WarningSensitivity)
 
         ' The cells collection gets the same parent sum and total sensitivity as the summary.
@@ -181,12 +181,12 @@ Partial Public Class Segmentation
 
     Public Sub PrepareDefaultSegmentTypes() Implements Global.Cydalio.Olap.Data.ISegmentation.PrepareDefaultSegmentTypes
 
-        If Cells.Count <= 0 Then
+        If Me.SegmentationCells.Count <= 0 Then
 
             Exit Sub
         End If
         Dim i As Int32 = 0
-        For Each Cell As ISegmentationCell In Cells
+        For Each Cell As ISegmentationCell In Me.SegmentationCells
             i += 1
 
             ' FoundFail and FoundWarning come from PrepareSegmentSummary, which must run first.
@@ -194,11 +194,11 @@ Partial Public Class Segmentation
             ' Warning, and the rest become Normal. In the example, cell 1 is Failure, cell 2 is
             ' Warning, and cells 3 and 4 are Normal.
             If i <= Me.SegementationSummary.FoundFail Then
-                Cell.Type = Global.Cydalio.Common.Analysis.SegementationCellEnum.Failure
+                Cell.DefaultType = Global.Cydalio.Common.Analysis.SegementationCellEnum.Failure
             ElseIf i > Me.SegementationSummary.FoundFail AndAlso i <= Me.SegementationSummary.FoundWarning + Me.SegementationSummary.FoundFail Then
-                Cell.Type = Global.Cydalio.Common.Analysis.SegementationCellEnum.Warning
+                Cell.DefaultType = Global.Cydalio.Common.Analysis.SegementationCellEnum.Warning
             Else
-                Cell.Type = Global.Cydalio.Common.Analysis.SegementationCellEnum.Normal
+                Cell.DefaultType = Global.Cydalio.Common.Analysis.SegementationCellEnum.Normal
             End If
         Next
 

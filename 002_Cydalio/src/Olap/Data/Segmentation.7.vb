@@ -88,6 +88,8 @@ Namespace Olap.Data
 
     Public Class SegmentationCells
         Inherits List(Of Data.ISegmentationCell)
+        Public Property ParentSum As Double
+        Public Property FoundSensitivity As Double
 
         Public Sub New()
             MyBase.New()

@@ -22,14 +22,12 @@ Partial Public Class Segmentation
     Public Sub New(ByRef MyPivotMeasure As PivotMeasure)
 
         ' Every new segmentation gets its own id.
-        mvarID = CreateUniqueID()
+        mvarID = Guid.NewGuid().ToString()
         ' Type starts as Undefined until something sets it.
         mvarType = SegmentationEnum.Undefined
-        ' The measure is stored before Initialize and Find run, so both calls can already reach
-        ' it.
+        ' The measure is stored before Init runs.
         mvarPivotMeasure = MyPivotMeasure
-        Initialize()
-        Find()
+        Init()
     End Sub
 #End Region
 
