@@ -50,6 +50,15 @@ Public Class ReportGroup
         End Get
     End Property
 
+    ''' <summary>
+    ''' The panel group of a sheet, read from its element of the file.
+    ''' </summary>
+    Friend Sub New(ByVal MyReportSheet As ReportSheet, ByVal MyRootNode As Xml.XmlNode)
+        Me.New(MyReportSheet)
+        mvarRootNode = MyRootNode
+        InitialiseDocument()
+    End Sub
+
     Private Sub New(ByVal MyReportSheet As ReportSheet)
         mvarReportSheet = MyReportSheet
         ' Each instance gets its own ID here; it is not read from the XML.

@@ -25,6 +25,15 @@ Public Class ReportPanel
     ''' Constructor
     ''' </summary>
     ''' <remarks></remarks>
+    ''' <summary>
+    ''' The panel of a group, read from its element of the file.
+    ''' </summary>
+    Friend Sub New(ByVal MyReportGroup As ReportGroup, ByVal MyRootNode As XmlNode)
+        Me.New(MyReportGroup)
+        mvarRootNode = MyRootNode
+        InitialiseDocument()
+    End Sub
+
     Private Sub New(ByVal MyReportGroup As ReportGroup)
 
         ' The constructor is Private, so instances can only be created from inside this class.

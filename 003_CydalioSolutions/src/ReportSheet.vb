@@ -16,6 +16,15 @@ Public Class ReportSheet
     ''' <summary>
     ''' Starts invalid with DashBoard and Horizontal defaults until the XML is read.
     ''' </summary>
+    ''' <summary>
+    ''' The report sheet of a report file, read from its element of the file.
+    ''' </summary>
+    Friend Sub New(ByVal MySolutionFile As SolutionFile, ByVal MyRootNode As XmlNode)
+        Me.New(MySolutionFile)
+        mvarRootNode = MyRootNode
+        InitialiseDocument()
+    End Sub
+
     Private Sub New(ByVal MySolutionFile As SolutionFile)
         mvarSolutionFile = MySolutionFile
         mvarRootNode = Nothing

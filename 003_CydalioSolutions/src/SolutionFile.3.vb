@@ -67,7 +67,7 @@ Partial Public Class SolutionFile
                     File.Move(Me.FullName, MyNewFile)
 
                     MyFileInfo = New FileInfo(MyNewFile)
-                    Me.ParentChanged(MyFileInfo)
+                    Me.InitialiseRepository(MyFileInfo)
                     RenameFile = True
                 End If
             Catch ex As Exception
@@ -226,7 +226,7 @@ Partial Public Class SolutionFile
             ' Create a new FileInfo instance & update the FileInfo.
             MyFileInfo = New FileInfo(MyFileName)
             ' let the ParentChanged do it's thing.
-            Me.ParentChanged(MyFileInfo)
+            Me.InitialiseRepository(MyFileInfo)
 
             If Me.IsValid Then
                 MySolutionFileElement = Me.DocumentFile

@@ -42,6 +42,34 @@ Partial Public Class SolutionFile
         mvarIsValid = False
         mvarAllowCascading = False
     End Sub
+    ''' <summary>
+    ''' An existing report file of a folder, read from disk.
+    ''' </summary>
+    Friend Sub New(ByVal MyParent As SolutionFolder, ByVal MyFileInfo As FileInfo)
+        Me.New()
+        mvarParent = MyParent
+        InitialiseRepository(MyFileInfo)
+        InitialiseDocument()
+    End Sub
+
+    ''' <summary>
+    ''' A new report file in a folder, with one sheet, group and panel.
+    ''' </summary>
+    Private Sub New(ByVal MyParent As SolutionFolder, ByVal MyFileName As String)
+        Me.New()
+        mvarParent = MyParent
+        CreateDocument(MyFileName)
+    End Sub
+
+    ''' <summary>
+    ''' The report file written again with the given sheets, linked parameters and comments.
+    ''' </summary>
+    Private Sub New(ByVal MySolutionFile As SolutionFile, ByVal MyReportSheetTypes As ReportSheetTypes, ByVal MyLinkedParameters As LinkedParameters, ByVal MyComments As String, ByVal MyAllowCascading As Boolean)
+        Me.New()
+        mvarParent = MySolutionFile.mvarParent
+        CreateDocument(MySolutionFile.FullName, MyReportSheetTypes, MyLinkedParameters, MyComments, MyAllowCascading)
+    End Sub
+
     Public ReadOnly Property Document() As XmlDocument
         Get
             Return mvarDocument

@@ -14,6 +14,15 @@ Public Class SolutionPivotStyle
   ''' <summary>
   ''' Private, so only code inside this class can create an instance.
   ''' </summary>
+  ''' <summary>
+  ''' The pivot style kept in Solutions.Cydalio, read from its element of the file.
+  ''' </summary>
+  Friend Sub New(ByVal MyParent As SolutionClient, ByVal MyRootNode As XmlNode)
+    Me.New(MyParent)
+    mvarRootNode = MyRootNode
+    InitialiseDocument()
+  End Sub
+
   Private Sub New(ByVal MyParent As SolutionClient)
     mvarParent = MyParent
     mvarName = String.Empty
