@@ -25,6 +25,22 @@ Public Class SolutionCube
         mvarSolutionDatabase = MySolutionDatabase
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionDatabase, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionDatabase, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
+
 #Region "Public Properties"
     ''' <summary>
     ''' Each collection is created on first access, so these properties never return Nothing,

@@ -20,6 +20,22 @@ Public Class SolutionDatabase
         Me.mvarSolutionServer = MySolutionServer
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionServer, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionServer, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
+
 #End Region
 
 #Region " Public properties "

@@ -9,6 +9,22 @@ Public Class SolutionDimension
     Sub New(ByRef MySolutionCube As SolutionCube)
         mvarSolutionCube = MySolutionCube
     End Sub
+
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
     Private mvarSolutionHierarchies As SolutionHierarchies
     ''' <summary>
     ''' Created on first access, so a dimension without hierarchies still returns an empty

@@ -5,6 +5,22 @@ Public Class SolutionHierarchy
     Public Sub New(ByRef MySolutionDimension As SolutionDimension)
         mvarSolutionDimension = MySolutionDimension
     End Sub
+
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionDimension, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionDimension, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
     Private mvarSolutionMembers As SolutionMembers
     Public ReadOnly Property SolutionMembers() As SolutionMembers
         Get

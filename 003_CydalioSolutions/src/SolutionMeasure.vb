@@ -14,6 +14,25 @@ Public Class SolutionMeasure
     Private mvarScope As MeasureScopeEnum
 #End Region
 #Region " Constructors "
+    Public Sub New(ByRef MyParent As SolutionMeasureGroup)
+        mvarSolutionMeasureGroup = MyParent
+    End Sub
+
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionMeasureGroup, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionMeasureGroup, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
 #End Region
 
 #Region " Overridden Properties "

@@ -17,6 +17,22 @@ Public Class SolutionMeasureGroup
         mvarSolutionCube = MySolutionCube
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
+
     Public ReadOnly Property SolutionMeasures As SolutionMeasures
         Get
             ' The measures list is created on first use, so this property never returns

@@ -19,6 +19,25 @@ Partial Public Class SolutionMember
 #End Region
 
 #Region " Constructors "
+    Public Sub New(ByRef MyParent As SolutionHierarchy)
+        mvarSolutionHierarchy = MyParent
+    End Sub
+
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionHierarchy, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionHierarchy, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
 
 #End Region
 

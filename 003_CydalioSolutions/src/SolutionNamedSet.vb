@@ -16,6 +16,22 @@ Public Class SolutionNamedSet
         mvarSolutionNamedSetGroup = MySolutionNamedSetGroup
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionNamedSetGroup, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionNamedSetGroup, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
+
 #End Region 'Constructor
 
 #Region "Properties"

@@ -119,6 +119,22 @@ Public Class SolutionNamedSetGroup
     End Sub
 
     ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
+
+    ''' <summary>
     ''' Created on first read, so callers never get Nothing.
     ''' </summary>
     Public ReadOnly Property SolutionNamedSets As SolutionNamedSets

@@ -14,6 +14,22 @@ Public Class SolutionServer
         mvarSolutionClient = MySolutionClient
 
     End Sub
+
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionClient, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
+    ''' <summary>
+    ''' A new item of the given name.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionClient, ByVal MyName As String)
+        Me.New(MyParent)
+        mvarName = MyName
+    End Sub
     Public Overrides ReadOnly Property SolutionClient() As SolutionClient
 
         Get

@@ -9,6 +9,14 @@ Public Class SolutionSubQuery
         mvarSolutionSubQueryGroup = MySolutionSubQueryGroup
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionSubQueryGroup, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
     Private mvarExpression As String
     Public Property Expression() As String
         Get

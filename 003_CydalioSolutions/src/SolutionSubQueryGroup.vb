@@ -11,6 +11,14 @@ Public Class SolutionSubQueryGroup : Inherits SolutionBase
 
     End Sub
 
+    ''' <summary>
+    ''' The item read from its element of SolutionObjects.Cydalio.
+    ''' </summary>
+    Public Sub New(ByRef MyParent As SolutionCube, ByVal MyItemRoot As System.Xml.XmlElement)
+        Me.New(MyParent)
+        InitialiseDocument(MyItemRoot)
+    End Sub
+
     Public ReadOnly Property SolutionSubQueries() As SolutionSubQueries
         Get
 
