@@ -733,6 +733,14 @@ Namespace C1.Win.C1InputPanel
             ApplyVisibility()
             ResumeLayout()
         End Sub
+        ''' <summary>Group headers span the panel's width.</summary>
+        Protected Overrides Sub OnClientSizeChanged(e As EventArgs)
+            MyBase.OnClientSizeChanged(e)
+            For Each h In Items.OfType(Of InputGroupHeader)()
+                h.Control.Width = Math.Max(100, ClientSize.Width - h.Control.Margin.Horizontal - 4)
+            Next
+        End Sub
+
         Friend Sub ApplyVisibility()
             Dim collapsed = False
             For Each it In Items
