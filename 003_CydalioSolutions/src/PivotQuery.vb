@@ -737,7 +737,7 @@ Public Class PivotQuery
             objMyAxis = MyAxis
 
             Select Case objMyAxis
-                Case PivotAxisIndex.RowAxis
+                Case PivotAxisIndex.AxisIndexRow
                     ' Reading RowAxisNode may itself create the RowAxis section with all three
                     ' children, in which case this lookup already finds AxisMembers.
                     objResult2 = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisMembers")
@@ -745,13 +745,13 @@ Public Class PivotQuery
                         Me.SolutionFile.PrepareDocElement(CType(Me.RowAxisNode, XmlElement), "AxisMembers")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisMembers")
-                Case PivotAxisIndex.FilterAxis
+                Case PivotAxisIndex.AxisIndexFilter
                     objResult3 = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisMembers")
                     If objResult3 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.FilterAxisNode, XmlElement), "AxisMembers")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisMembers")
-                Case PivotAxisIndex.SubcubeAxis
+                Case PivotAxisIndex.AxisIndexSubcube
                     objResult4 = XMLHelper.GetXmlNode(Me.SubcubeAxisNode, "AxisMembers")
                     If objResult4 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.SubcubeAxisNode, XmlElement), "AxisMembers")
@@ -783,7 +783,7 @@ Public Class PivotQuery
             objMyAxis = MyAxis
 
             Select Case objMyAxis
-                Case PivotAxisIndex.ColumnAxis
+                Case PivotAxisIndex.AxisIndexColumn
                     ' Each case reads its axis property more than once. Only the first read
                     ' can create the axis, so later reads return the same node.
                     objResult2 = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisFunctions")
@@ -791,19 +791,19 @@ Public Class PivotQuery
                         Me.SolutionFile.PrepareDocElement(CType(Me.ColumnAxisNode, XmlElement), "AxisFunctions")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisFunctions")
-                Case PivotAxisIndex.RowAxis
+                Case PivotAxisIndex.AxisIndexRow
                     objResult3 = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisFunctions")
                     If objResult3 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.RowAxisNode, XmlElement), "AxisFunctions")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisFunctions")
-                Case PivotAxisIndex.FilterAxis
+                Case PivotAxisIndex.AxisIndexFilter
                     objResult4 = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisFunctions")
                     If objResult4 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.FilterAxisNode, XmlElement), "AxisFunctions")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisFunctions")
-                Case PivotAxisIndex.SubcubeAxis
+                Case PivotAxisIndex.AxisIndexSubcube
                     objResult5 = XMLHelper.GetXmlNode(Me.SubcubeAxisNode, "AxisFunctions")
                     If objResult5 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.SubcubeAxisNode, XmlElement), "AxisFunctions")
@@ -832,25 +832,25 @@ Public Class PivotQuery
             objMyAxis = MyAxis
 
             Select Case objMyAxis
-                Case PivotAxisIndex.ColumnAxis
+                Case PivotAxisIndex.AxisIndexColumn
                     objResult2 = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisHierarchies")
                     If objResult2 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.ColumnAxisNode, XmlElement), "AxisHierarchies")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisHierarchies")
-                Case PivotAxisIndex.RowAxis
+                Case PivotAxisIndex.AxisIndexRow
                     objResult3 = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisHierarchies")
                     If objResult3 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.RowAxisNode, XmlElement), "AxisHierarchies")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisHierarchies")
-                Case PivotAxisIndex.FilterAxis
+                Case PivotAxisIndex.AxisIndexFilter
                     objResult4 = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisHierarchies")
                     If objResult4 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.FilterAxisNode, XmlElement), "AxisHierarchies")
                     End If
                     objResult = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisHierarchies")
-                Case PivotAxisIndex.SubcubeAxis
+                Case PivotAxisIndex.AxisIndexSubcube
                     objResult5 = XMLHelper.GetXmlNode(Me.SubcubeAxisNode, "AxisHierarchies")
                     If objResult5 Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(CType(Me.SubcubeAxisNode, XmlElement), "AxisHierarchies")

@@ -333,7 +333,7 @@ Public Class RankQuadrantQuery
             Dim MyNode As XmlNode
 
             Select Case MyAxis
-                Case PivotAxisIndex.RowAxis
+                Case PivotAxisIndex.AxisIndexRow
                     MyNode = Common.XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisMembers")
                     If MyNode Is Nothing Then
                         ' Reading RowAxisNode may itself create RowAxis with all three child
@@ -342,7 +342,7 @@ Public Class RankQuadrantQuery
                         Me.SolutionFile.PrepareDocElement(DirectCast(Me.RowAxisNode, XmlElement), "AxisMembers")
                     End If
                     MyAxisNode = Common.XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisMembers")
-                Case PivotAxisIndex.FilterAxis
+                Case PivotAxisIndex.AxisIndexFilter
                     MyNode = Common.XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisMembers")
                     If MyNode Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(DirectCast(Me.FilterAxisNode, XmlElement), "AxisMembers")
@@ -374,19 +374,19 @@ Public Class RankQuadrantQuery
             Dim MyNode As XmlNode
 
             Select Case MyAxis
-                Case PivotAxisIndex.RowAxis
+                Case PivotAxisIndex.AxisIndexRow
                     MyNode = Common.XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisHierarchies")
                     If MyNode Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(DirectCast(Me.RowAxisNode, XmlElement), "AxisHierarchies")
                     End If
                     MyAxisNode = Common.XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisHierarchies")
-                Case PivotAxisIndex.ColumnAxis
+                Case PivotAxisIndex.AxisIndexColumn
                     MyNode = Common.XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisHierarchies")
                     If MyNode Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(DirectCast(Me.ColumnAxisNode, XmlElement), "AxisHierarchies")
                     End If
                     MyAxisNode = Common.XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisHierarchies")
-                Case PivotAxisIndex.FilterAxis
+                Case PivotAxisIndex.AxisIndexFilter
                     MyNode = Common.XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisHierarchies")
                     If MyNode Is Nothing Then
                         Me.SolutionFile.PrepareDocElement(DirectCast(Me.FilterAxisNode, XmlElement), "AxisHierarchies")

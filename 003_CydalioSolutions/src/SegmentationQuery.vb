@@ -318,7 +318,7 @@ Public Class SegmentationQuery
     Default Public Overridable ReadOnly Property AxisMembersNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode
         Get
             Select Case MyAxis
-                Case Olap.Data.PivotAxisIndex.ColumnAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexColumn
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisMembers")
 
@@ -332,7 +332,7 @@ Public Class SegmentationQuery
                     Return myNode
 
 
-                Case Olap.Data.PivotAxisIndex.RowAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexRow
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisMembers")
 
@@ -345,7 +345,7 @@ Public Class SegmentationQuery
 
                     Return myNode
 
-                Case Olap.Data.PivotAxisIndex.FilterAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexFilter
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisMembers")
 
@@ -372,7 +372,7 @@ Public Class SegmentationQuery
     Public Overridable ReadOnly Property AxisHierarchiesNode(ByVal MyAxis As Olap.Data.PivotAxisIndex) As System.Xml.XmlNode
         Get
             Select Case MyAxis
-                Case Olap.Data.PivotAxisIndex.ColumnAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexColumn
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.ColumnAxisNode, "AxisHierarchies")
 
@@ -383,7 +383,7 @@ Public Class SegmentationQuery
 
                     Return myNode
 
-                Case Olap.Data.PivotAxisIndex.RowAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexRow
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.RowAxisNode, "AxisHierarchies")
 
@@ -395,7 +395,7 @@ Public Class SegmentationQuery
 
                     Return myNode
 
-                Case Olap.Data.PivotAxisIndex.FilterAxisIndex
+                Case Olap.Data.PivotAxisIndex.AxisIndexFilter
 
                     Dim myNode As System.Xml.XmlNode = XMLHelper.GetXmlNode(Me.FilterAxisNode, "AxisHierarchies")
 
