@@ -254,7 +254,7 @@ Namespace BIAnalysis.Segmentation
         ''' <summary>
         ''' The filters are created on first access, so this property never returns Nothing.
         ''' </summary>
-        Public ReadOnly Property PivotFilters() As PivotFilters Implements IOlapInfo.PivotFilters
+        Public ReadOnly Property PivotFilters() As PivotFilters
             Get
                 If mvarPivotFilters Is Nothing Then
                     mvarPivotFilters = New PivotFilters
@@ -272,7 +272,7 @@ Namespace BIAnalysis.Segmentation
         ''' <summary>
         ''' SAData must not be Nothing here, unlike in the node builders, which check it.
         ''' </summary>
-        Public ReadOnly Property ColumnClause() As String Implements Cydalio.Olap.Data.IOlapInfo.ColumnClause
+        Public ReadOnly Property ColumnClause() As String
             Get
                 Dim myString As String = String.Empty
 
@@ -295,19 +295,19 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property WhereClause() As String Implements Cydalio.Olap.Data.IOlapInfo.WhereClause
+        Public ReadOnly Property WhereClause() As String
             Get
                 Return mvarWhereClause
             End Get
         End Property
 
-        Public ReadOnly Property DrilldownLevel() As String Implements Cydalio.Olap.Data.IOlapInfo.DrilldownLevel
+        Public ReadOnly Property DrilldownLevel() As String
             Get
                 Return mvarDrilldownLevel
             End Get
         End Property
 
-        Public ReadOnly Property DrilldownMember() As String Implements Cydalio.Olap.Data.IOlapInfo.DrilldownMember
+        Public ReadOnly Property DrilldownMember() As String
             Get
                 Return mvarDrilldownMember
             End Get

@@ -289,7 +289,7 @@ Namespace BIAnalysis.Segmentation
 
 #Region " IOlapInfo "
 
-        Public ReadOnly Property Cube As Cydalio.Connectors.Olap.Cube Implements Cydalio.Olap.Data.IOlapInfo.Cube
+        Public ReadOnly Property Cube As Cydalio.Connectors.Olap.Cube
             Get
 
                 ' Returns Nothing until a server is assigned.

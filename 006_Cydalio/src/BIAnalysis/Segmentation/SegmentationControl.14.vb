@@ -191,7 +191,7 @@ Namespace BIAnalysis.Segmentation
 
 #Region " IQueryHistory Implementation "
 
-        Public ReadOnly Property IsSegmentationAnalysis() As Boolean Implements Solutions.IQueryHistory.IsSegmentationAnalysis
+        Public ReadOnly Property IsSegmentationAnalysis() As Boolean
             Get
                 Dim HasMeasures As Boolean
                 ' With no measures, or an empty list, the result is False.

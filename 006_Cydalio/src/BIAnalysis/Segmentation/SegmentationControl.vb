@@ -165,7 +165,7 @@ Partial Public MustInherit Class SegmentationControl
 
     Public MustOverride Function GetSnapShot() As SASnapshot
 
-    Public MustOverride Sub ExecuteHistory() Implements IQueryHistory.ExecuteHistory
+    Public MustOverride Sub ExecuteHistory()
 
     Public MustOverride Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True) Implements IQuery.SaveQuery
 

@@ -66,7 +66,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public Property CanFireEvents As Boolean Implements COD.IPivotStyle.CanFireEvents
+        Public Property CanFireEvents As Boolean
 
 
         Public ReadOnly Property QueryDataSource() As CS.DataSource Implements CS.IQuery.QueryDataSource
@@ -174,7 +174,7 @@ Namespace Win.OLAP
 
         End Sub
 
-        Public ReadOnly Property SmartTable() As COD.SmartTable Implements COD.IOlapInfo.SmartTable
+        Public ReadOnly Property SmartTable() As COD.SmartTable
             Get
                 Return mvarSmartTable
             End Get
@@ -316,7 +316,7 @@ Namespace Win.OLAP
         ''' The setter stores any value, but a negative one reads back as 0 and the getter writes
         ''' that 0 back. For example, after StartRow = -3 a read gives 0.
         ''' </summary>
-        Public Property StartRow As Integer Implements COD.IPivotProperty.StartRow
+        Public Property StartRow As Integer
             Get
                 If mvarStartRow < 0 Then
                     mvarStartRow = 0
@@ -331,7 +331,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Same clamping as StartRow: a stored -1 reads back as 0.
         ''' </summary>
-        Public Property StartColumn As Integer Implements COD.IPivotProperty.StartColumn
+        Public Property StartColumn As Integer
             Get
                 If mvarStartColumn < 0 Then
                     mvarStartColumn = 0

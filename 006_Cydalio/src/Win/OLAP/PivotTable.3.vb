@@ -71,7 +71,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property PivotData As Cydalio.Olap.Data.PivotData Implements Cydalio.Olap.Data.IPivotProperty.PivotData
+        Public ReadOnly Property PivotData As Cydalio.Olap.Data.PivotData
             Get
                 Return Me.mvarPivotData
             End Get
@@ -96,7 +96,7 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        Public Property FiltersDisplayMode As Connectors.Olap.FiltersDisplayModeEnum Implements Cydalio.Olap.Data.IOlapInfo.FiltersDisplayMode
+        Public Property FiltersDisplayMode As Connectors.Olap.FiltersDisplayModeEnum
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("FiltersDisplayMode")
 
@@ -166,7 +166,7 @@ Namespace Win.OLAP
 #End Region
 
 #Region "Layouts"
-        Public Property ShowEmptyValuesInRows As Boolean Implements Cydalio.Olap.Data.IOlapInfo.ShowEmptyValuesInRows
+        Public Property ShowEmptyValuesInRows As Boolean
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowEmptyValuesInRows")
 
@@ -206,7 +206,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public Property ShowIndentInRows As Boolean Implements Cydalio.Olap.Data.IOlapInfo.ShowIndentInRows
+        Public Property ShowIndentInRows As Boolean
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowIndentInRows")
 
@@ -232,7 +232,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public Property ShowEmptyValuesInColumns As Boolean Implements Cydalio.Olap.Data.IOlapInfo.ShowEmptyValuesInColumns
+        Public Property ShowEmptyValuesInColumns As Boolean
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowEmptyValuesInColumns")
 

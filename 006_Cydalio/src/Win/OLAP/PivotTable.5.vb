@@ -92,7 +92,7 @@ Partial Public MustInherit Class PivotTable
         End Set
     End Property
 
-    Public Property UseServerFormatting() As Boolean Implements IPivotProperty.UseServerFormatting
+    Public Property UseServerFormatting() As Boolean
         Get
             Dim mvarReturnValue As Boolean
             Dim mvarProperty As PivotProperty
@@ -136,7 +136,7 @@ Partial Public MustInherit Class PivotTable
         End Set
     End Property
 
-    Public Property UserName() As String Implements IQueryHistory.UserName
+    Public Property UserName() As String
         Get
             ' Never returns Nothing. An unset name is stored and returned as an empty string.
             If String.IsNullOrEmpty(mvarUserName) Then mvarUserName = String.Empty
@@ -147,7 +147,7 @@ Partial Public MustInherit Class PivotTable
         End Set
     End Property
 
-    Public Property Roles() As String Implements IQueryHistory.Roles
+    Public Property Roles() As String
         Get
             ' Never returns Nothing. Unset roles become an empty string.
             If String.IsNullOrEmpty(mvarRoles) Then mvarRoles = String.Empty

@@ -100,7 +100,7 @@ Partial Public MustInherit Class PivotTable
     ''' Returns Nothing when there is no QueryToolBar or the mode is not Report, Chart or Pivot,
     ''' because the getter then ends without a Return.
     ''' </summary>
-    Public ReadOnly Property PivotCommand() As Cydalio.Olap.Data.IPivotCommand Implements Cydalio.Solutions.IQueryPivot.Query, Cydalio.Olap.Data.IPivotProperty.PivotCommand
+    Public ReadOnly Property PivotCommand() As Cydalio.Olap.Data.IPivotCommand Implements Cydalio.Solutions.IQueryPivot.Query
         Get
             Dim HasCommand As Boolean
             If QueryToolBar IsNot Nothing Then

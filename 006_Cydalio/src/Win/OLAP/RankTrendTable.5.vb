@@ -101,7 +101,7 @@ Partial Public MustInherit Class RankTrendTable
 
         End Get
     End Property
-    Public Property ShowStatistics() As Boolean Implements IPivotStyle.ShowStatistics
+    Public Property ShowStatistics() As Boolean
         Get
             ' A missing property or one with no value reads as False, so a switch is off until it
             ' has been saved.
@@ -121,7 +121,7 @@ Partial Public MustInherit Class RankTrendTable
             RefreshTable()
         End Set
     End Property
-    Public Property ShowRankBehaviour() As Boolean Implements IPivotStyle.ShowRankBehaviour
+    Public Property ShowRankBehaviour() As Boolean
         Get
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankBehaviour"), PivotProperty)
             Dim result As Boolean
@@ -137,7 +137,7 @@ Partial Public MustInherit Class RankTrendTable
             RefreshTable()
         End Set
     End Property
-    Public Property ShowRankTrend() As Boolean Implements IPivotStyle.ShowRankTrend
+    Public Property ShowRankTrend() As Boolean
         Get
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankTrend"), PivotProperty)
             Dim result As Boolean
@@ -153,7 +153,7 @@ Partial Public MustInherit Class RankTrendTable
             RefreshTable()
         End Set
     End Property
-    Public Property ShowDataBehaviour() As Boolean Implements IPivotStyle.ShowDataBehaviour
+    Public Property ShowDataBehaviour() As Boolean
         Get
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataBehaviour"), PivotProperty)
             Dim result As Boolean
@@ -169,7 +169,7 @@ Partial Public MustInherit Class RankTrendTable
             RefreshTable()
         End Set
     End Property
-    Public Property ShowDataTrend() As Boolean Implements IPivotStyle.ShowDataTrend
+    Public Property ShowDataTrend() As Boolean
         Get
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataTrend"), PivotProperty)
             Dim result As Boolean

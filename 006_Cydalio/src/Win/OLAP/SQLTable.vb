@@ -590,7 +590,7 @@ Namespace Win.OLAP
         ''' are skipped. The stored value is the grid's BuildString of the parsed style, not the
         ''' incoming text.
         ''' </summary>
-        Public Sub SetSelectedStyle(ByVal MyPivotTableStyles As SolutionPivotStyle) Implements IPivotStyle.SetSelectedStyle
+        Public Sub SetSelectedStyle(ByVal MyPivotTableStyles As SolutionPivotStyle)
             If MyPivotTableStyles Is Nothing Then Exit Sub
 
             BeginUpdate()
