@@ -39,10 +39,13 @@ Partial Public Class RankQuadrantGraph
         End Get
     End Property
 
-    Public ReadOnly Property ColorSchema() As ColorSchemaEnum
+    Public Property ColorSchema() As ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
         Get
             Return Me.mvarColorSchema
         End Get
+        Set(ByVal value As ColorSchemaEnum)
+            Me.mvarColorSchema = value
+        End Set
     End Property
 
 #End Region

@@ -293,7 +293,7 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public Sub MoveFirst()
+        Public Sub MoveFirst() Implements IQueryHistory.MoveFirst
             Dim HasMoreElements As Boolean
 
             Dim objHistory As PivotHistory

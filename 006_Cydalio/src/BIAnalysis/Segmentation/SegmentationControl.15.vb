@@ -34,7 +34,7 @@ Namespace BIAnalysis.Segmentation
 
 #Region " Methods and Properties "
 
-    Public Sub MoveLast()
+    Public Sub MoveLast() Implements IQueryHistory.MoveLast
       Dim mySAData As SAData
       If Me.PivotHistories.Count <= 1 Then Return
       ' mvarHistoryOn is set back to True on every path that does not reach RefreshData.
@@ -74,7 +74,7 @@ Namespace BIAnalysis.Segmentation
     End Sub
 
 
-    Public Sub MoveNext()
+    Public Sub MoveNext() Implements IQueryHistory.MoveNext
       Dim mySAData As SAData
       If Me.PivotHistories.Count <= 1 Then Return
       mvarHistoryOn = False
@@ -111,7 +111,7 @@ Namespace BIAnalysis.Segmentation
     End Sub
 
 
-    Public Sub MovePrevious()
+    Public Sub MovePrevious() Implements IQueryHistory.MovePrevious
       Dim mySAData As SAData
       If Me.PivotHistories.Count <= 1 Then Return
       mvarHistoryOn = False

@@ -207,7 +207,7 @@ Public Class PivotFunctionSource
     End Sub
 
     Private mvarColorSchema As ColorSchemaEnum
-    Public Property ColorSchema() As ColorSchemaEnum
+    Public Property ColorSchema() As ColorSchemaEnum Implements IColorSchema.ColorSchema
         Get
             ColorSchema = mvarColorSchema
         End Get

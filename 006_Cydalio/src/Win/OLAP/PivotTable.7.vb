@@ -71,7 +71,7 @@ Partial   Public MustInherit Class PivotTable
 
 #Region "Histories"
 
-    Public ReadOnly Property CurrentHistoryIndex() As Integer
+    Public ReadOnly Property CurrentHistoryIndex() As Integer Implements Cydalio.Solutions.IQueryHistory.CurrentHistoryIndex
         Get
             Return mvarCurrentHistoryIndex
 
@@ -82,7 +82,7 @@ Partial   Public MustInherit Class PivotTable
     ''' <summary>
     ''' Created on first read, so the Move members can use Count without a Nothing check.
     ''' </summary>
-    Public ReadOnly Property PivotHistories() As PivotHistories
+    Public ReadOnly Property PivotHistories() As PivotHistories Implements Cydalio.Solutions.IQueryHistory.PivotHistories
         Get
 
             Dim MyValue As PivotHistories
@@ -96,7 +96,7 @@ Partial   Public MustInherit Class PivotTable
 
     End Property
 
-    Public ReadOnly Property IsHistoryOn() As Boolean
+    Public ReadOnly Property IsHistoryOn() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsHistoryOn
         Get
             Return mvarHistoryOn
         End Get
@@ -106,7 +106,7 @@ Partial   Public MustInherit Class PivotTable
     ''' With zero or one entry, all four Move properties return False. First and Previous share the
     ''' same test, as do Next and Last.
     ''' </summary>
-    Public ReadOnly Property IsMoveFirstEnabled() As Boolean
+    Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveFirstEnabled
         Get
 
             Dim MyValue As Boolean
@@ -122,7 +122,7 @@ Partial   Public MustInherit Class PivotTable
     End Property
 
 
-    Public ReadOnly Property IsMovePreviousEnabled() As Boolean
+    Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMovePreviousEnabled
         Get
             Dim MyValue As Boolean
 
@@ -137,7 +137,7 @@ Partial   Public MustInherit Class PivotTable
     End Property
 
 
-    Public ReadOnly Property IsMoveNextEnabled() As Boolean
+    Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveNextEnabled
         Get
             Dim MyValue As Boolean
 
@@ -149,7 +149,7 @@ Partial   Public MustInherit Class PivotTable
         End Get
     End Property
 
-    Public ReadOnly Property IsMoveLastEnabled() As Boolean
+    Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveLastEnabled
         Get
             Dim MyValue As Boolean
 
@@ -166,7 +166,7 @@ Partial   Public MustInherit Class PivotTable
     ''' Shadows hides any base member of this name, so a call through a C1FlexGrid reference does
     ''' not reach this method.
     ''' </summary>
-    Public Shadows Sub MoveFirst()
+    Public Shadows Sub MoveFirst() Implements Cydalio.Solutions.IQueryHistory.MoveFirst
         ' At least two entries are needed; with one there is nowhere to move.
         If PivotHistories.Count <= 1 Then Exit Sub
 
@@ -245,7 +245,7 @@ Partial   Public MustInherit Class PivotTable
         End Try
     End Sub
 
-    Public Shadows Sub MovePrevious()
+    Public Shadows Sub MovePrevious() Implements Cydalio.Solutions.IQueryHistory.MovePrevious
 
         If PivotHistories.Count <= 1 Then Exit Sub
 
