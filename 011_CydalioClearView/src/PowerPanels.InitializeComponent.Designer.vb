@@ -293,7 +293,6 @@ Partial Class PowerPanels
         Me.RBPublishPowerPanelsRepository = New C1.Win.C1Ribbon.RibbonButton()
         Me.RS9 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.RBSaveAsPowerPanels = New C1.Win.C1Ribbon.RibbonButton()
-        Me.ObjectExplorer = New C1.Win.C1Command.C1NavBar()
         Me.SplitterMain = New System.Windows.Forms.Splitter()
         Me.C1PanelSolutions = New C1.Win.C1Command.C1NavBarPanel()
         Me.C1NavBarHorizontalRule1 = New C1.Win.C1Command.C1NavBarHorizontalRule()
@@ -301,6 +300,7 @@ Partial Class PowerPanels
         Me.C1PanelRepository = New C1.Win.C1Command.C1NavBarPanel()
         Me.C1NavBarHorizontalRule2 = New C1.Win.C1Command.C1NavBarHorizontalRule()
         Me.C1NavBarHorizontalRule3 = New C1.Win.C1Command.C1NavBarHorizontalRule()
+        Me.ObjectExplorer = New C1.Win.C1Command.C1NavBar()
         Me.RCBWindowAllowCascading = New C1.Win.C1Ribbon.RibbonCheckBox()
         Me.RibbonSeparator7 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.RBSaveAsMSReport = New C1.Win.C1Ribbon.RibbonButton()
@@ -422,10 +422,10 @@ Partial Class PowerPanels
         Me.CommandDockRight.SuspendLayout()
         Me.DockingTabRight.SuspendLayout()
         Me.DockingTabFill.SuspendLayout()
-        Me.ObjectExplorer.SuspendLayout()
         Me.C1PanelSolutions.SuspendLayout()
         Me.C1PanelReportingServices.SuspendLayout()
         Me.C1PanelRepository.SuspendLayout()
+        Me.ObjectExplorer.SuspendLayout()
         Me.SuspendLayout()
         '
         'CPRibbon
@@ -1926,7 +1926,7 @@ Partial Class PowerPanels
         'SBPanelStatus
         '
         Me.SBPanelStatus.Name = "SBPanelStatus"
-        Me.SBPanelStatus.Text = "Panel Status"
+        Me.SBPanelStatus.Text = ""
         '
         'RibbonSeparator1
         '
@@ -1935,7 +1935,7 @@ Partial Class PowerPanels
         'SBPanelServer
         '
         Me.SBPanelServer.Name = "SBPanelServer"
-        Me.SBPanelServer.Text = "Panel Server"
+        Me.SBPanelServer.Text = "(Server)"
         '
         'RibbonSeparator3
         '
@@ -1944,7 +1944,7 @@ Partial Class PowerPanels
         'SBPanelDatabase
         '
         Me.SBPanelDatabase.Name = "SBPanelDatabase"
-        Me.SBPanelDatabase.Text = "Panel Database"
+        Me.SBPanelDatabase.Text = "(Database)"
         '
         'RibbonSeparator4
         '
@@ -1953,7 +1953,7 @@ Partial Class PowerPanels
         'SBPanelCube
         '
         Me.SBPanelCube.Name = "SBPanelCube"
-        Me.SBPanelCube.Text = "Panel Cube"
+        Me.SBPanelCube.Text = "(Cube)"
         '
         'RibbonSeparator14
         '
@@ -1962,7 +1962,7 @@ Partial Class PowerPanels
         'SBPanelInfo
         '
         Me.SBPanelInfo.Name = "SBPanelInfo"
-        Me.SBPanelInfo.Text = "Panel Info"
+        Me.SBPanelInfo.Text = ""
         '
         'RibbonSeparator26
         '
@@ -1971,17 +1971,17 @@ Partial Class PowerPanels
         'RLAverage
         '
         Me.RLAverage.Name = "RLAverage"
-        Me.RLAverage.Text = "Average"
+        Me.RLAverage.Text = ""
         '
         'RLCount
         '
         Me.RLCount.Name = "RLCount"
-        Me.RLCount.Text = "Count"
+        Me.RLCount.Text = ""
         '
         'RLSum
         '
         Me.RLSum.Name = "RLSum"
-        Me.RLSum.Text = "Sum"
+        Me.RLSum.Text = ""
         '
         'SBProgressBar
         '
@@ -1994,7 +1994,7 @@ Partial Class PowerPanels
         'RLSolution
         '
         Me.RLSolution.Name = "RLSolution"
-        Me.RLSolution.Text = "Solution"
+        Me.RLSolution.Text = ""
         '
         'RibbonSeparator12
         '
@@ -2210,19 +2210,6 @@ Partial Class PowerPanels
         Me.RBSaveAsPowerPanels.Name = "RBSaveAsPowerPanels"
         Me.RBSaveAsPowerPanels.Text = "Save As Power Panels"
         '
-        'ObjectExplorer
-        '
-        Me.ObjectExplorer.Controls.Add(Me.C1PanelSolutions)
-        Me.ObjectExplorer.Controls.Add(Me.C1PanelReportingServices)
-        Me.ObjectExplorer.Controls.Add(Me.C1PanelRepository)
-        Me.ObjectExplorer.AllowCollapse = True
-        Me.ObjectExplorer.Dock = System.Windows.Forms.DockStyle.Left
-        Me.ObjectExplorer.Location = New System.Drawing.Point(0, 152)
-        Me.ObjectExplorer.Size = New System.Drawing.Size(250, 559)
-        Me.ObjectExplorer.TabIndex = 2
-        Me.ObjectExplorer.Name = "ObjectExplorer"
-        Me.ObjectExplorer.Text = "Object Explorer"
-        '
         'SplitterMain
         '
         Me.SplitterMain.Dock = System.Windows.Forms.DockStyle.Left
@@ -2274,6 +2261,19 @@ Partial Class PowerPanels
         Me.C1NavBarHorizontalRule3.Dock = System.Windows.Forms.DockStyle.Top
         Me.C1NavBarHorizontalRule3.Name = "C1NavBarHorizontalRule3"
         Me.C1NavBarHorizontalRule3.Text = "Nav Bar Horizontal Rule"
+        '
+        'ObjectExplorer
+        '
+        Me.ObjectExplorer.Controls.Add(Me.C1PanelSolutions)
+        Me.ObjectExplorer.Controls.Add(Me.C1PanelReportingServices)
+        Me.ObjectExplorer.Controls.Add(Me.C1PanelRepository)
+        Me.ObjectExplorer.AllowCollapse = True
+        Me.ObjectExplorer.Dock = System.Windows.Forms.DockStyle.Left
+        Me.ObjectExplorer.Location = New System.Drawing.Point(0, 152)
+        Me.ObjectExplorer.Size = New System.Drawing.Size(250, 559)
+        Me.ObjectExplorer.TabIndex = 2
+        Me.ObjectExplorer.Name = "ObjectExplorer"
+        Me.ObjectExplorer.Text = "Object Explorer"
         '
         'RCBWindowAllowCascading
         '
@@ -2859,10 +2859,10 @@ Partial Class PowerPanels
         Me.CommandDockRight.ResumeLayout(False)
         Me.DockingTabRight.ResumeLayout(False)
         Me.DockingTabFill.ResumeLayout(False)
-        Me.ObjectExplorer.ResumeLayout(False)
         Me.C1PanelSolutions.ResumeLayout(False)
         Me.C1PanelReportingServices.ResumeLayout(False)
         Me.C1PanelRepository.ResumeLayout(False)
+        Me.ObjectExplorer.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
         '

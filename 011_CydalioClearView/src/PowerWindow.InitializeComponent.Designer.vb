@@ -370,7 +370,7 @@ Partial Class PowerWindow
         'SBPanelServer
         '
         Me.SBPanelServer.Name = "SBPanelServer"
-        Me.SBPanelServer.Text = "Panel Server"
+        Me.SBPanelServer.Text = "(Server)"
         '
         'RibbonSeparator3
         '
@@ -379,7 +379,7 @@ Partial Class PowerWindow
         'SBPanelDatabase
         '
         Me.SBPanelDatabase.Name = "SBPanelDatabase"
-        Me.SBPanelDatabase.Text = "Panel Database"
+        Me.SBPanelDatabase.Text = "(Database)"
         '
         'RibbonSeparator4
         '
@@ -388,7 +388,7 @@ Partial Class PowerWindow
         'SBPanelCube
         '
         Me.SBPanelCube.Name = "SBPanelCube"
-        Me.SBPanelCube.Text = "Panel Cube"
+        Me.SBPanelCube.Text = "(Cube)"
         '
         'CommandDockLeft
         '
@@ -461,7 +461,7 @@ Partial Class PowerWindow
         'SBPanelStatus
         '
         Me.SBPanelStatus.Name = "SBPanelStatus"
-        Me.SBPanelStatus.Text = "Panel Status"
+        Me.SBPanelStatus.Text = ""
         '
         'RibbonSeparator7
         '
@@ -833,7 +833,7 @@ Partial Class PowerWindow
         'RLAverage
         '
         Me.RLAverage.Name = "RLAverage"
-        Me.RLAverage.Text = "Average"
+        Me.RLAverage.Text = ""
         '
         'RibbonSeparator2
         '
@@ -842,7 +842,7 @@ Partial Class PowerWindow
         'RLCount
         '
         Me.RLCount.Name = "RLCount"
-        Me.RLCount.Text = "Count"
+        Me.RLCount.Text = ""
         '
         'RibbonSeparator5
         '
@@ -851,7 +851,7 @@ Partial Class PowerWindow
         'RLSum
         '
         Me.RLSum.Name = "RLSum"
-        Me.RLSum.Text = "Sum"
+        Me.RLSum.Text = ""
         '
         'RibbonSeparator6
         '
@@ -892,7 +892,7 @@ Partial Class PowerWindow
         'SBPanelInfo
         '
         Me.SBPanelInfo.Name = "SBPanelInfo"
-        Me.SBPanelInfo.Text = "Panel Info"
+        Me.SBPanelInfo.Text = ""
         '
         'RGPivotOptionsEditor
         '
@@ -1221,7 +1221,7 @@ Partial Class PowerWindow
         'RLSolution
         '
         Me.RLSolution.Name = "RLSolution"
-        Me.RLSolution.Text = "Solution"
+        Me.RLSolution.Text = ""
         '
         'RibbonSeparator10
         '
