@@ -18,6 +18,27 @@ Partial Public Class CVMember
     MyBase.New()
   End Sub
 
+  ' A CVMember stands for its owner (a hierarchy, a level, or a member with an option); its
+  ' caption, which UniqueName reads, is the owner's unique name.
+  Public Sub New(ByVal MyHierarchy As Hierarchy)
+    Me.New()
+    mvarOwner = MyHierarchy
+    MyBase.Caption = MyHierarchy.UniqueName
+  End Sub
+
+  Public Sub New(ByVal MyLevel As Level)
+    Me.New()
+    mvarOwner = MyLevel
+    MyBase.Caption = MyLevel.UniqueName
+  End Sub
+
+  Public Sub New(ByVal MyMember As Member, ByVal MyMemberOption As MemberOption)
+    Me.New()
+    mvarOwner = MyMember
+    mvarMemberOption = MyMemberOption
+    MyBase.Caption = MyMember.UniqueName
+  End Sub
+
   ''' <summary>
   ''' Owner types are matched exactly, so a subclass of Hierarchy, Level or Member falls to Case
   ''' Else and Nothing is returned. A Nothing owner also returns Nothing.
@@ -261,14 +282,14 @@ Partial Public Class CVMember
         ' Case True always matches, so this branch always runs.
         Case True
 
-          mHierarchy = CustomTimePeriodHierarchy(Me)
+          mHierarchy = Me.Hierarchy
           mNothing = mHierarchy Is Nothing
 
           ' A member with no custom time period hierarchy is never a time hierarchy.
           If mNothing Then
             IsTimeHierarchy = False
           Else
-            IsTimeHierarchy = GetHierarchyType(mHierarchy)
+            IsTimeHierarchy = mHierarchy.IsTimeHierarchy
           End If
 
       End Select

@@ -397,6 +397,15 @@ Namespace Connectors.Olap
         GreaterOrEqual = 7
         First
         Last
+        Equal = Equals
+        EqualTo = Equals
+        StartsWith = BeginsWith
+        [Like] = Contains
+        LessThan = Smaller
+        LessThanOrEqual = SmallerOrEqual
+        LessThanOrEqualTo = SmallerOrEqual
+        GreaterThan = Greater
+        GreaterThanOrEqualTo = GreaterOrEqual
     End Enum
 
     ''' <summary>

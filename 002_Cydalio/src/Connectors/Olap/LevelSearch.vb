@@ -8,8 +8,6 @@ Partial Public Class LevelSearch
     ' ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''' 
 
     Public Sub New()
-        ' Passes this instance so the shared setup runs during construction.
-        InitializeLevelSearch(Me)
     End Sub
 
 #End Region

@@ -549,6 +549,18 @@ Public Enum PivotAxisIndex
     AxisIndexSubcube = 100
     AxisIndex0 = AxisIndexColumn
     AxisIndex1 = AxisIndexRow
+    Column = AxisIndexColumn
+    Columns = AxisIndexColumn
+    ColumnAxis = AxisIndexColumn
+    ColumnHeader1 = AxisIndexColumn
+    DataAxis = AxisIndexColumn
+    Row = AxisIndexRow
+    Rows = AxisIndexRow
+    RowAxis = AxisIndexRow
+    RowHeader1 = AxisIndexRow
+    CategoryAxis = AxisIndexRow
+    Slicer = AxisIndexFilter
+    FilterAxis = AxisIndexFilter
 End Enum
 
 ''' <summary>

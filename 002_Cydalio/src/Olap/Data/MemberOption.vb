@@ -39,6 +39,41 @@ Namespace Olap.Data
         SearchConditions = Option_SearchConditions
         OpeningPeriod = Option_OpeningPeriod
         ClosingPeriod = Option_ClosingPeriod
+        None = Option_None
+        MemberOptionChildren = Option_Children
+        MemberOptionDescendants = Option_Descendants
+        MemberOptionFilter = Option_Filter
+        MemberOptionPrevMember = Option_PrevMember
+        MemberOptionNextMember = Option_NextMember
+        MemberOptionFirstChild = Option_FirstChild
+        MemberOptionFirstSibling = Option_FirstSibling
+        MemberOptionLastChild = Option_LastChild
+        MemberOptionLastSibling = Option_LastSibling
+        Option_ChildrenMembers = Option_Children
+        ChildrenMembers = Option_Children
+        Option_AllDescendents = Option_Descendants
+        Descendant = Option_Descendants
+        Option_FilteredChildren = Option_Filter
+        FilterChildren = Option_Filter
+        Option_SearchedChildren = Option_SearchConditions
+        Search = Option_SearchConditions
+        Conditions = Option_SearchConditions
+        [Next] = Option_NextMember
+        Previous = Option_PrevMember
+        ' Options that no Option_ value stands for.
+        Custom = 16
+        MemberOptionCustomSubset = Custom
+        Self = 17
+        Member = 18
+        Owner = 19
+        Matched = 20
+        MDXCriteria = 21
+        Buildin = 22
+        Siblings = 23
+        Level = 24
+        DescendantLevel = 25
+        Expression = 26
+        ParallelPeriods = 27
 
     End Enum
 #End Region
