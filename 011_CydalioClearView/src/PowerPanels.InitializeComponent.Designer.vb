@@ -2887,7 +2887,10 @@ Partial Class PowerPanels
         AddHandler Me.RBActivatePowerPanel.Click, AddressOf Me.RBActivatePowerPanel_Click
         AddHandler Me.ObjectExplorer.CollapseButtonClick, AddressOf Me.ObjectExplorer_CollapseButtonClick
         AddHandler Me.ObjectExplorer.SelectedPanelChanged, AddressOf Me.ObjectExplorer_SelectedPanelChanged
+        AddHandler Me.DragDrop, AddressOf Me.OnMeDragDrop
+        AddHandler Me.DragOver, AddressOf Me.OnMeDragOver
         AddHandler Me.Shown, AddressOf Me.OnMeShown
+        AddHandler Me.Closing, AddressOf Me.OnMeClosing
         AddHandler Me.RBSaveAsExcel.Click, AddressOf Me.OnRBExportToExcel
         AddHandler Me.RBSaveAsMSReport.Click, AddressOf Me.OnRBSaveAsMSReport
         AddHandler Me.RBSendMailNative.Click, AddressOf Me.OnRBSendMailNative
@@ -2940,7 +2943,10 @@ Partial Class PowerPanels
         AddHandler Me.RBStartPageNodeSizeMedium.Click, AddressOf Me.OnRBStartPageNodeSize
         AddHandler Me.RBStartPageNodeSizeLarge.Click, AddressOf Me.OnRBStartPageNodeSize
         AddHandler Me.DockingTabFill.SelectedIndexChanged, AddressOf Me.DockingTabFill_SelectedIndexChanged
+        AddHandler Me.DockingTabFill.TabPageClosing, AddressOf Me.DockingTabFill_TabPageClosing
         AddHandler Me.DockingTabRight.SelectedIndexChanged, AddressOf Me.DockingTabRight_SelectedIndexChanged
+        AddHandler Me.DockingTabRight.TabPageClosed, AddressOf Me.DockingTabRight_TabPageClosed
+        AddHandler Me.DockingTabRight.TabPageClosing, AddressOf Me.DockingTabRight_TabPageClosing
         AddHandler Me.RBAppOptions.Click, AddressOf Me.RBAppOptions_Click
         AddHandler Me.RBHelpPowerPanelsOnWeb.Click, AddressOf Me.OnHelpMenus
         AddHandler Me.RBHelpFAQ.Click, AddressOf Me.OnHelpMenus
@@ -2962,6 +2968,7 @@ Partial Class PowerPanels
         AddHandler Me.RBParameters_40_Maximum.Click, AddressOf Me.OnDistrbutionParametersChanged
         AddHandler Me.RBParameters_60_Maximum.Click, AddressOf Me.OnDistrbutionParametersChanged
         AddHandler Me.RBParameters_80_Maximum.Click, AddressOf Me.OnDistrbutionParametersChanged
+        AddHandler Me.RCPReferenceColor.SelectedColorChanged, AddressOf Me.OnReferenceColorChanged
         AddHandler Me.RBGraphReset.Click, AddressOf Me.OnRBGraphReset
         AddHandler Me.RTBGraph2DHeader.TextChanged, AddressOf Me.OnRTBHeaderFooterTextChanged
         AddHandler Me.RTBGraph2DFooter.TextChanged, AddressOf Me.OnRTBHeaderFooterTextChanged
@@ -2980,6 +2987,7 @@ Partial Class PowerPanels
         AddHandler Me.RBPortrait.Click, AddressOf Me.OnRBOrientation
         AddHandler Me.RBLandscape.Click, AddressOf Me.OnRBOrientation
         AddHandler Me.RSBPivotGraph2D.Click, AddressOf Me.OnRSBPivotGraph2D
+        AddHandler Me.RBPivotOptions.Click, AddressOf Me.RSBPivotOptions_Click
         AddHandler Me.RBPivotSwapAxis.Click, AddressOf Me.OnRBSwapAxis
         AddHandler Me.RBChangeDataSource.Click, AddressOf Me.OnChangeDataSource
         AddHandler Me.RBMDXBuilder.Click, AddressOf Me.OnRBMDXBuilder
@@ -2988,6 +2996,7 @@ Partial Class PowerPanels
         AddHandler Me.RBPublishPowerPanelsRepository.Click, AddressOf Me.OnPublishPowerPanelsRepository
         AddHandler Me.RBPowerPanelsRepository.Click, AddressOf Me.RBPowerPanelsRepository_Click
         AddHandler Me.RBRepositoryConnect.Click, AddressOf Me.RBRepositoryConnect_Click
+        AddHandler Me.RBParameterCreate.Click, AddressOf Me.OnMenuCreateParameter
         AddHandler Me.RBGraph3DTypeBar.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeScatter.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeSurface.Click, AddressOf Me.OnGraph3dType

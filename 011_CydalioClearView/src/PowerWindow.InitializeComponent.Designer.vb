@@ -1836,13 +1836,17 @@ Partial Class PowerWindow
         AddHandler Me.RTBNear.Click, AddressOf Me.OnRTBAlignment
         AddHandler Me.RTBCenter.Click, AddressOf Me.OnRTBAlignment
         AddHandler Me.RTBFar.Click, AddressOf Me.OnRTBAlignment
+        AddHandler Me.Shown, AddressOf Me.PivotTableWindow_Shown
         AddHandler Me.RBHistoryFirst.Click, AddressOf Me.OnHistoryClick
         AddHandler Me.RBHistoryPrevious.Click, AddressOf Me.OnHistoryClick
         AddHandler Me.RBHistoryNext.Click, AddressOf Me.OnHistoryClick
         AddHandler Me.RBHistoryLast.Click, AddressOf Me.OnHistoryClick
         AddHandler Me.RBChangeDataSource.Click, AddressOf Me.RBChangeDataSource_Click
         AddHandler Me.DockingTabFill.SelectedIndexChanged, AddressOf Me.DockingTabFill_SelectedIndexChanged
+        AddHandler Me.DockingTabFill.TabPageClosing, AddressOf Me.DockingTabFill_TabPageClosing
         AddHandler Me.DockingTabRight.SelectedIndexChanged, AddressOf Me.DockingTabRight_SelectedIndexChanged
+        AddHandler Me.DockingTabRight.TabPageClosed, AddressOf Me.DockingTabRight_TabPageClosed
+        AddHandler Me.DockingTabRight.TabPageClosing, AddressOf Me.DockingTabRight_TabPageClosing
         AddHandler Me.RSBConnectToCube.Click, AddressOf Me.RSBConnectToCube_Click
         AddHandler Me.RBGraphReset.Click, AddressOf Me.OnRBGraphReset
         AddHandler Me.RTBGraph2DHeader.TextChanged, AddressOf Me.OnRTBHeaderFooterTextChanged
@@ -1861,6 +1865,7 @@ Partial Class PowerWindow
         AddHandler Me.MenuNewWindowInReport.Click, AddressOf Me.OnMenuNewWindowInReport
         AddHandler Me.MenuNewWindowInWindow.Click, AddressOf Me.OnMenuNewWindowInWindow
         AddHandler Me.RSBPivotGraph2D.Click, AddressOf Me.OnRSBPivotGraph2D
+        AddHandler Me.RBPivotOptions.Click, AddressOf Me.RSBPivotOptions_Click
         AddHandler Me.RBPivotSwapAxis.Click, AddressOf Me.OnRBSwapAxis
         AddHandler Me.RBChangeDataSource.Click, AddressOf Me.OnChangeDataSource
         AddHandler Me.RBMDXBuilder.Click, AddressOf Me.OnRBMDXBuilder
