@@ -2847,6 +2847,7 @@ Partial Class PowerPanels
         Me.Controls.Add(Me.CommandDockRight)
         Me.Controls.Add(Me.CVSTatusBar)
         Me.Controls.Add(Me.CPRibbon)
+        Me.AllowDrop = True
         Me.Name = "PowerPanels"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "PowerPanels"
