@@ -1178,6 +1178,8 @@ Partial Class PowerPanels
         '
         'RSBDeleteSheet
         '
+        Me.RSBDeleteSheet.Items.Add(Me.RBDeleteActiveSheet)
+        Me.RSBDeleteSheet.Items.Add(Me.RBDeleteNonActiveSheet)
         Me.RSBDeleteSheet.Name = "RSBDeleteSheet"
         Me.RSBDeleteSheet.Text = "Delete Sheet"
         '
@@ -1238,8 +1240,8 @@ Partial Class PowerPanels
         Me.CVSTatusBar.LeftPaneItems.Add(Me.RLSum)
         Me.CVSTatusBar.LeftPaneItems.Add(Me.SBProgressBar)
         Me.CVSTatusBar.LeftPaneItems.Add(Me.RSActivation)
-        Me.CVSTatusBar.LeftPaneItems.Add(Me.RLSolution)
-        Me.CVSTatusBar.LeftPaneItems.Add(Me.RibbonSeparator12)
+        Me.CVSTatusBar.RightPaneItems.Add(Me.RLSolution)
+        Me.CVSTatusBar.RightPaneItems.Add(Me.RibbonSeparator12)
         Me.CVSTatusBar.Location = New System.Drawing.Point(0, 711)
         Me.CVSTatusBar.Size = New System.Drawing.Size(1016, 23)
         Me.CVSTatusBar.Name = "CVSTatusBar"
@@ -1880,8 +1882,6 @@ Partial Class PowerPanels
         '
         Me.RGSnapShot.Items.Add(Me.RBSnapShot)
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator50)
-        Me.RGSnapShot.Items.Add(Me.RBDeleteActiveSheet)
-        Me.RGSnapShot.Items.Add(Me.RBDeleteNonActiveSheet)
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator18)
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator19)
         Me.RGSnapShot.Name = "RGSnapShot"

@@ -362,7 +362,7 @@ Partial Class PowerWindow
         Me.CVSTatusBar.LeftPaneItems.Add(Me.RLCount)
         Me.CVSTatusBar.LeftPaneItems.Add(Me.RLSum)
         Me.CVSTatusBar.LeftPaneItems.Add(Me.SBPanelInfo)
-        Me.CVSTatusBar.LeftPaneItems.Add(Me.RLSolution)
+        Me.CVSTatusBar.RightPaneItems.Add(Me.RLSolution)
         Me.CVSTatusBar.Location = New System.Drawing.Point(0, 711)
         Me.CVSTatusBar.Size = New System.Drawing.Size(1016, 23)
         Me.CVSTatusBar.Name = "CVSTatusBar"
@@ -1271,8 +1271,6 @@ Partial Class PowerWindow
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator50)
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator19)
         Me.RGSnapShot.Items.Add(Me.RibbonSeparator18)
-        Me.RGSnapShot.Items.Add(Me.RBDeleteActiveSheet)
-        Me.RGSnapShot.Items.Add(Me.RBDeleteNonActiveSheet)
         Me.RGSnapShot.Name = "RGSnapShot"
         Me.RGSnapShot.Text = "Snap Shot"
         '
@@ -1306,6 +1304,8 @@ Partial Class PowerWindow
         Me.RGSaveAs.Items.Add(Me.RibbonSeparator71)
         Me.RGSaveAs.Items.Add(Me.RBNewSheetSingle)
         Me.RGSaveAs.Items.Add(Me.RBNewSheetDashBoard)
+        Me.RGSaveAs.Items.Add(Me.RBDeleteActiveSheet)
+        Me.RGSaveAs.Items.Add(Me.RBDeleteNonActiveSheet)
         Me.RGSaveAs.Name = "RGSaveAs"
         Me.RGSaveAs.Text = "Save As"
         '
