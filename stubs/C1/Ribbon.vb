@@ -1326,6 +1326,14 @@ Namespace C1.Win.C1Ribbon
         Inherits Form
         Public Property VisualStyleHolder As VisualStyle
         Public Property VisualStyle As VisualStyle
+        Public Property BackgroundColor As Color
+            Get
+                Return BackColor
+            End Get
+            Set(value As Color)
+                BackColor = value
+            End Set
+        End Property
     End Class
 
 End Namespace
