@@ -46,7 +46,7 @@ Namespace OlapParser
 
                 If HierarchyTotal = 1 Then
                     'una sola gerarchia
-                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).Members.Count > 0 Then
+                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).ParserMembers.Count > 0 Then
                         mvarSelectMdx = mvarSelectMdx + mvarParserHierarchies.Item(0).ToMdxMembersString
                     Else
                         mvarSelectMdx = mvarSelectMdx + "{|"
@@ -59,7 +59,7 @@ Namespace OlapParser
                     mvarSelectMdx = mvarSelectMdx + "Generate|"
                     mvarSelectMdx = mvarSelectMdx + "(|"
 
-                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).Members.Count > 0 Then
+                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).ParserMembers.Count > 0 Then
                         mvarSelectMdx = mvarSelectMdx + mvarParserHierarchies.Item(0).ToMdxMember
                     Else
                         mvarSelectMdx = mvarSelectMdx + "{|"
@@ -77,7 +77,7 @@ Namespace OlapParser
                     CubeSubQueryCrossProductMdx = CubeSubQueryCrossProductMdx + "Generate|"
                     CubeSubQueryCrossProductMdx = CubeSubQueryCrossProductMdx + "(|"
 
-                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).Members.Count > 0 Then
+                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(0).ParserMembers.Count > 0 Then
                         CubeSubQueryCrossProductMdx = CubeSubQueryCrossProductMdx + mvarParserHierarchies.Item(0).ToMdxMember
                     Else
                         CubeSubQueryCrossProductMdx = CubeSubQueryCrossProductMdx + "{|"
@@ -131,7 +131,7 @@ Namespace OlapParser
 
                     ' The member list is used only when HasFiores is set and this hierarchy has
                     ' members. Otherwise the whole set is wrapped in braces.
-                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(I1).Members.Count > 0 Then
+                    If mvarParserHierarchies.HasFiores AndAlso mvarParserHierarchies.Item(I1).ParserMembers.Count > 0 Then
                         mvarSelectMdx = mvarSelectMdx + mvarParserHierarchies.Item(I1).ToMdxMembersString
                         mvarSelectMdx = mvarSelectMdx + "|"
                     Else

@@ -32,10 +32,10 @@ Partial Public Class Parser
             'Add parse objects to hierarchy
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
-                    If MyHierarchy.Functions.Count > 0 Then
+                    If MyHierarchy.ParserFunctions.Count > 0 Then
                         HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
                         If HierarchyExists Then
-                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.Functions
+                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
                                 DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
                         End If
@@ -86,12 +86,12 @@ Partial Public Class Parser
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
-                    If MyHierarchy.Functions.Count > 0 Then
+                    If MyHierarchy.ParserFunctions.Count > 0 Then
                         ' Functions are restored only into hierarchies whose key still exists
                         ' after the rebuild. Functions of hierarchies that vanished are dropped.
                         HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
                         If HierarchyExists Then
-                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.Functions
+                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
                                 ' Each function is cloned, so the rebuilt hierarchy does not hold
                                 ' the same function objects as the snapshot.
                                 DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
@@ -133,10 +133,10 @@ Partial Public Class Parser
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
-                    If MyHierarchy.Functions.Count > 0 Then
+                    If MyHierarchy.ParserFunctions.Count > 0 Then
                         HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
                         If HierarchyExists Then
-                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.Functions
+                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
                                 DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
                         End If
@@ -215,13 +215,13 @@ Partial Public Class Parser
                 'Add parse objects to hierarchy
                 For Each MyClonedHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
-                    If MyClonedHierarchy.Functions.Count > 0 Then
+                    If MyClonedHierarchy.ParserFunctions.Count > 0 Then
 
                         MyHierarchyExists = Not (Me.ParserHierarchies.Item(MyClonedHierarchy.Key) Is Nothing)
 
                         If MyHierarchyExists Then
 
-                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyClonedHierarchy.Functions
+                            For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyClonedHierarchy.ParserFunctions
                                 DirectCast(Me.ParserHierarchies.Item(MyClonedHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
 

@@ -190,9 +190,9 @@ Namespace OlapParser
 			For Each MyParserObject In mvarParserObjects
 
 				' The type test is exact, so subclasses of CalculatedMember do not match.
-				If MyParserObject.OlapObject IsNot Nothing AndAlso MyParserObject.OlapObject.GetType() Is GetType(c.CalculatedMember) AndAlso MyParserObject.ParserHierarchy IsNot Nothing AndAlso MyParserObject.ParserHierarchy.Name = MyCalculatedMember.Hierarchy.Name Then
+				If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(c.CalculatedMember) AndAlso MyParserObject.ParserHierarchy IsNot Nothing AndAlso MyParserObject.ParserHierarchy.Name = MyCalculatedMember.Hierarchy.Name Then
 
-					If DirectCast(MyParserObject.OlapObject, c.CalculatedMember).Name = MyCalculatedMember.Name Then
+					If DirectCast(MyParserObject.ServerObject, c.CalculatedMember).Name = MyCalculatedMember.Name Then
 
 						FoundCalculatedMember = True
 

@@ -12,8 +12,8 @@ Namespace OlapParser
                 ' Matches only objects whose type is exactly CalculatedSet, not a derived type,
                 ' and whose hierarchy has the same unique name as the given set's. The name is
                 ' compared on the next line.
-                If MyObject.Object Is Nothing = False AndAlso MyObject.Object.GetType Is GetType(CalculatedSet) AndAlso MyObject.ParserHierarchy Is Nothing = False AndAlso MyObject.ParserHierarchy.UniqueName = MyCalculatedMember.Hierarchy.UniqueName Then
-                    If CType(MyObject.Object, CalculatedSet).Name = MyCalculatedMember.Name Then
+                If MyObject.ServerObject Is Nothing = False AndAlso MyObject.ServerObject.GetType Is GetType(CalculatedSet) AndAlso MyObject.ParserHierarchy Is Nothing = False AndAlso MyObject.ParserHierarchy.UniqueName = MyCalculatedMember.Hierarchy.UniqueName Then
+                    If CType(MyObject.ServerObject, CalculatedSet).Name = MyCalculatedMember.Name Then
                         MyFound = True
                         Exit For
                     End If

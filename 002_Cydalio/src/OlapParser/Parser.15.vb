@@ -46,7 +46,7 @@ Namespace OlapParser
                     End If
                 Else
                     ' Calculated member for the total
-                    strMember = udtHier.HierName & ".[" & udtHier.Caption & " Total]"
+                    strMember = udtHier.Name & ".[" & udtHier.Caption & " Total]"
                     colValues.Add(strMember)
                     ' The formula is quoted and followed by the same "|" separator used between
                     ' the other parts of the output.
@@ -61,7 +61,7 @@ Namespace OlapParser
                     strFormula = strFormula & "'|"
                     ' Replaces every occurrence, case-sensitively, so both placeholders may appear
                     ' more than once in the formula.
-                    strFormula = Replace(strFormula, "DIMENSION_|", udtHier.HierName, 1, -1, CompareMethod.Binary)
+                    strFormula = Replace(strFormula, "DIMENSION_|", udtHier.Name, 1, -1, CompareMethod.Binary)
                     strFormula = Replace(strFormula, "SET_|", TopBottomSetName, 1, -1, CompareMethod.Binary)
                     strWithMdx = strWithMdx & "MEMBER|" & strMember & "|AS|" & strFormula
                 End If

@@ -21,11 +21,11 @@ Partial Public Class Parser
 
 			For Each Obj As ParserObject In mvarParserObjects
 				' Hierarchies are matched by UniqueName, not by reference.
-				If Obj IsNot Nothing AndAlso Obj.MyParserHierarchy IsNot Nothing AndAlso Obj.MyParserHierarchy.UniqueName = MyParserHierarchy.UniqueName Then
+				If Obj IsNot Nothing AndAlso Obj.MyParserHierarchy IsNot Nothing AndAlso Obj.ParserHierarchy.UniqueName = MyParserHierarchy.UniqueName Then
 					If Obj.MyParserObjectEnum = ParserObjectEnum.CalculatedSet Then
 						' The exact type must match, so subclasses of CalculatedSet are not
 						' returned.
-						If Obj.P_Object IsNot Nothing AndAlso Obj.P_Object.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
+						If Obj.P_Object IsNot Nothing AndAlso Obj.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
 							myReturn.Add(CType(Obj.P_Object, Cydalio.Connectors.Olap.CalculatedSet))
 						End If
 					End If
@@ -73,8 +73,8 @@ Partial Public Class Parser
 
             For Each myObject1 As ParserObject In ParserObjects
 
-                If Not (myObject1.P_Object Is Nothing) Then
-                    If myObject1.P_UniqueName = MyReferenceUniqueName Then
+                If Not (myObject1.ServerObject Is Nothing) Then
+                    If myObject1.UniqueName = MyReferenceUniqueName Then
                         ' Inserts right after the reference object. If no object has that unique
                         ' name, nothing is added at all.
                         ParserObjects.Insert(C + 1, MyObject)
@@ -124,11 +124,11 @@ Partial Public Class Parser
 
             For Each Obj As ParserObject In mvarParserObjects
                 ' Members without a hierarchy are ignored.
-                If Obj IsNot Nothing AndAlso Obj.MyParserHierarchy IsNot Nothing Then
-                    If Obj.MyParserObjectEnum = ParserObjectEnum.CalculatedMember Then
-                        If Obj.P_Object IsNot Nothing AndAlso Obj.P_Object.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
+                If Obj IsNot Nothing AndAlso Obj.ParserHierarchy IsNot Nothing Then
+                    If Obj.Type = ParserObjectEnum.CalculatedMember Then
+                        If Obj.ServerObject IsNot Nothing AndAlso Obj.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
                             ' The first member of any type other than Normal is enough.
-                            If Not (CType(Obj.P_Object, Cydalio.Connectors.Olap.CalculatedMember).MyCalculatedMemberType = Cydalio.Connectors.Olap.CalculatedMemberType.Normal) Then
+                            If Not (CType(Obj.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).MyCalculatedMemberType = Cydalio.Connectors.Olap.CalculatedMemberType.Normal) Then
                                 Return True
                             End If
                         End If

@@ -57,8 +57,8 @@ Partial Public Class Parser
             IsMemberVisible = True
 
             MyHierarchyItemText = MyParserObject.GetDisplayText
-            MyHierarchyName = MyParserObject.Name
-            Select Case MyParserObject.ObjectType
+            MyHierarchyName = MyParserObject.Caption
+            Select Case MyParserObject.Type
                 Case OlapObjectEnum.Hierarchy
                     MyParserObjectType = ParserObjectEnum.Hierarchy
                 Case OlapObjectEnum.Level

@@ -144,9 +144,9 @@ Namespace OlapParser
                         Dim LParserMemberFound As Boolean = False
 
                         LDim = LParserObject.DimensionUniqueName
-                        LMem = LParserObject.Name
+                        LMem = LParserObject.Caption
 
-                        If LParserObject.ParserObjectType = ParserObjectEnum.CalculatedMember Then
+                        If LParserObject.Type = ParserObjectEnum.CalculatedMember Then
 
                             LObjectType = ParserObjectEnum.CalculatedMember
 

@@ -31,52 +31,52 @@ Partial Public Class Parser
                     ' Selected members are used only when the collection is in member selection
                     ' mode and this hierarchy has members. Otherwise the whole hierarchy is used,
                     ' wrapped in braces.
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyMembersMdx
                     Else
                         strMdx = strMdx & "{|"
-                        strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strMdx = strMdx & mvarParserHierarchies(0).UniqueName
                         strMdx = strMdx & "}|"
                     End If
 
                 Case 2
                     strMdx = strMdx & "Generate|"
                     strMdx = strMdx & "(|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         ' When nesting with Generate, the first hierarchy uses the Generate form
                         ' of its member list. A single hierarchy uses the plain form instead.
                         strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyGenerateMembersMdx
                     Else
                         strMdx = strMdx & "{|"
-                        strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strMdx = strMdx & mvarParserHierarchies(0).UniqueName
                         strMdx = strMdx & "}|"
                     End If
                     strMdx = strMdx & ",|"
                     ' The second hierarchy is given the first hierarchy's name to build its part
                     ' of the Generate.
-                    strMdx = strMdx & mvarParserHierarchies(1).GetGenerateSubstring(mvarParserHierarchies(0).ParserHierarchyName)
+                    strMdx = strMdx & mvarParserHierarchies(1).GetGenerateSubstring(mvarParserHierarchies(0).Name)
                     strMdx = strMdx & ")|"
 
                 Case Is > 2
                     strTemp = ""
                     strTemp = strTemp & "Generate|"
                     strTemp = strTemp & "(|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         strTemp = strTemp & mvarParserHierarchies(0).ParserHierarchyGenerateMembersMdx
                     Else
                         strTemp = strTemp & "{|"
-                        strTemp = strTemp & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strTemp = strTemp & mvarParserHierarchies(0).UniqueName
                         strTemp = strTemp & "}|"
                     End If
                     strTemp = strTemp & ",|"
-                    strTemp = strTemp & mvarParserHierarchies(1).GetGenerateSubstring(mvarParserHierarchies(0).ParserHierarchyName)
+                    strTemp = strTemp & mvarParserHierarchies(1).GetGenerateSubstring(mvarParserHierarchies(0).Name)
                     strTemp = strTemp & ")|"
 
                     intRemainingCount = mvarParserHierarchies.Count - 3
                     If intRemainingCount >= 0 Then
                         oStrings = New CPStrings
-                        oStrings.Add(mvarParserHierarchies(0).ParserHierarchyName)
-                        oStrings.Add(mvarParserHierarchies(1).ParserHierarchyName)
+                        oStrings.Add(mvarParserHierarchies(0).Name)
+                        oStrings.Add(mvarParserHierarchies(1).Name)
 
                         'Open a Generate for each further hierarchy
                         For intCount = 2 To mvarParserHierarchies.Count - 1
@@ -95,7 +95,7 @@ Partial Public Class Parser
                         For intCount2 = 2 To mvarParserHierarchies.Count - 1
                             ' The name is added before the call, so hierarchy i receives the names
                             ' of hierarchies 0 to i, its own included.
-                            oStrings.Add(mvarParserHierarchies(intCount2).ParserHierarchyName)
+                            oStrings.Add(mvarParserHierarchies(intCount2).Name)
                             strMdx = strMdx & ",|"
                             strMdx = strMdx & mvarParserHierarchies(intCount2).GetGenerateSubstringMultiple(oStrings)
                             strMdx = strMdx & ")|"
@@ -105,30 +105,30 @@ Partial Public Class Parser
         Else
             Select Case mvarParserHierarchies.Count
                 Case 1
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyMembersMdx
                     Else
                         strMdx = strMdx & "{|"
-                        strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strMdx = strMdx & mvarParserHierarchies(0).UniqueName
                         strMdx = strMdx & "}|"
                     End If
 
                 Case 2
                     strMdx = strMdx & "CrossJoin|"
                     strMdx = strMdx & "(|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyMembersMdx
                     Else
                         strMdx = strMdx & "{|"
-                        strMdx = strMdx & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strMdx = strMdx & mvarParserHierarchies(0).UniqueName
                         strMdx = strMdx & "}|"
                     End If
                     strMdx = strMdx & ",|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserMembers.Count > 0 Then
                         strMdx = strMdx & mvarParserHierarchies(1).ParserHierarchyMembersMdx
                     Else
                         strMdx = strMdx & "{|"
-                        strMdx = strMdx & mvarParserHierarchies(1).ParserHierarchyUniqueName
+                        strMdx = strMdx & mvarParserHierarchies(1).UniqueName
                         strMdx = strMdx & "}|"
                     End If
                     strMdx = strMdx & ")|"
@@ -137,19 +137,19 @@ Partial Public Class Parser
                     strTemp2 = ""
                     strTemp2 = strTemp2 & "CrossJoin|"
                     strTemp2 = strTemp2 & "(|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
                         strTemp2 = strTemp2 & mvarParserHierarchies(0).ParserHierarchyMembersMdx
                     Else
                         strTemp2 = strTemp2 & "{|"
-                        strTemp2 = strTemp2 & mvarParserHierarchies(0).ParserHierarchyUniqueName
+                        strTemp2 = strTemp2 & mvarParserHierarchies(0).UniqueName
                         strTemp2 = strTemp2 & "}|"
                     End If
                     strTemp2 = strTemp2 & ",|"
-                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserHierarchyMembers.Count > 0 Then
+                    If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserMembers.Count > 0 Then
                         strTemp2 = strTemp2 & mvarParserHierarchies(1).ParserHierarchyMembersMdx
                     Else
                         strTemp2 = strTemp2 & "{|"
-                        strTemp2 = strTemp2 & mvarParserHierarchies(1).ParserHierarchyUniqueName
+                        strTemp2 = strTemp2 & mvarParserHierarchies(1).UniqueName
                         strTemp2 = strTemp2 & "}|"
                     End If
                     strTemp2 = strTemp2 & ")|"
@@ -171,11 +171,11 @@ Partial Public Class Parser
                             strMdx = strMdx & ",|"
                             ' Each further hierarchy follows the same rule: its members when it
                             ' has any, otherwise the whole hierarchy in braces.
-                            If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(intCount4).ParserHierarchyMembers.Count > 0 Then
+                            If mvarParserHierarchies.IsMemberSelection AndAlso mvarParserHierarchies(intCount4).ParserMembers.Count > 0 Then
                                 strMdx = strMdx & mvarParserHierarchies(intCount4).ParserHierarchyMembersMdx
                             Else
                                 strMdx = strMdx & "{|"
-                                strMdx = strMdx & mvarParserHierarchies(intCount4).ParserHierarchyUniqueName
+                                strMdx = strMdx & mvarParserHierarchies(intCount4).UniqueName
                                 strMdx = strMdx & "}|"
                             End If
                             strMdx = strMdx & ")|"

@@ -82,7 +82,7 @@ Namespace OlapParser
                             mvarSelectMdx &= "}|"
                         End If
                         mvarSelectMdx &= ",|"
-                        mvarSelectMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).HierarchyName)
+                        mvarSelectMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).Name)
                         mvarSelectMdx &= ")|"
 
                     Case Is > 2
@@ -99,14 +99,14 @@ Namespace OlapParser
                             generateMdx &= "}|"
                         End If
                         generateMdx &= ",|"
-                        generateMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).HierarchyName)
+                        generateMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).Name)
                         generateMdx &= ")|"
 
                         remainingCount = mvarParserHierarchies.Count - 3
                         If remainingCount >= 0 Then
                             withMdx = New CPStrings
-                            withMdx.Add(mvarParserHierarchies(0).HierarchyName)
-                            withMdx.Add(mvarParserHierarchies(1).HierarchyName)
+                            withMdx.Add(mvarParserHierarchies(0).Name)
+                            withMdx.Add(mvarParserHierarchies(1).Name)
 
                             ' Opens one extra Generate( for every hierarchy past the second, and
                             ' the loop below closes each one. With 4 hierarchies this gives
@@ -122,7 +122,7 @@ Namespace OlapParser
                             ' is added before BuildCrossSets, so each call sees all earlier names
                             ' plus its own.
                             For n = 2 To mvarParserHierarchies.Count - 1
-                                withMdx.Add(mvarParserHierarchies(n).HierarchyName)
+                                withMdx.Add(mvarParserHierarchies(n).Name)
                                 mvarSelectMdx &= ",|"
                                 mvarSelectMdx &= mvarParserHierarchies(n).BuildCrossSets(withMdx)
                                 mvarSelectMdx &= ")|"

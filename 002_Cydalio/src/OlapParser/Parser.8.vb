@@ -88,7 +88,7 @@ Partial Public Class Parser
                 mvarSelectMdx = mvarSelectMdx & ",|"
                 ' The second hierarchy receives the first hierarchy's unique name so its set can
                 ' refer to the current outer member.
-                mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).HierarchyUniqueName)
+                mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).UniqueName)
                 mvarSelectMdx = mvarSelectMdx & ")|"
 
             ElseIf vHierarchyCount > 2 Then
@@ -107,7 +107,7 @@ Partial Public Class Parser
                 End If
 
                 vHoldingMdx = vHoldingMdx & ",|"
-                vHoldingMdx = vHoldingMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).HierarchyUniqueName)
+                vHoldingMdx = vHoldingMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).UniqueName)
                 vHoldingMdx = vHoldingMdx & ")|"
 
                 vHighestDimIndex = mvarParserHierarchies.Count - 3
@@ -115,8 +115,8 @@ Partial Public Class Parser
                 If vHighestDimIndex >= 0 Then
 
                     vHierarchyNames = New CPStrings()
-                    vHierarchyNames.Add(mvarParserHierarchies(0).HierarchyUniqueName)
-                    vHierarchyNames.Add(mvarParserHierarchies(1).HierarchyUniqueName)
+                    vHierarchyNames.Add(mvarParserHierarchies(0).UniqueName)
+                    vHierarchyNames.Add(mvarParserHierarchies(1).UniqueName)
 
                     ' One "Generate(" is opened for each hierarchy from index 2 on, and each is
                     ' closed by the ")" added at the matching step below. With 4 hierarchies this
@@ -132,7 +132,7 @@ Partial Public Class Parser
                     For vDimIndex = 2 To mvarParserHierarchies.Count - 1
                         ' The name is added before the call, so each hierarchy receives its own
                         ' name plus every name before it.
-                        vHierarchyNames.Add(mvarParserHierarchies(vDimIndex).HierarchyUniqueName)
+                        vHierarchyNames.Add(mvarParserHierarchies(vDimIndex).UniqueName)
                         mvarSelectMdx = mvarSelectMdx & ",|"
                         mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vDimIndex).GetCrossProductMdx(vHierarchyNames)
                         mvarSelectMdx = mvarSelectMdx & ")|"

@@ -120,19 +120,19 @@ Partial Public Class Parser
 
     Else
 
-      If Me.CurrentHierarchies Is Nothing Then
+      If Me.ParserHierarchies Is Nothing Then
 
-      ElseIf Me.CurrentHierarchies.Count <= 0 then
+      ElseIf Me.ParserHierarchies.Count <= 0 then
 
       Else
 
         For Each MyParserHierarchy in MyParserHierarchies
 
           ' Hierarchies that are not in the current set are skipped.
-          If Not (Me.CurrentHierarchies(MyParserHierarchy.UniqueName))  is nothing then
+          If Not (Me.ParserHierarchies(MyParserHierarchy.UniqueName))  is nothing then
 
-            Me.CurrentHierarchies(MyParserHierarchy.UniqueName).DisplayMode = MyParserHierarchy.DisplayMode
-            Me.CurrentHierarchies(MyParserHierarchy.UniqueName).DisplayLevel = MyParserHierarchy.DisplayLevel
+            Me.ParserHierarchies(MyParserHierarchy.UniqueName).DisplayMode = MyParserHierarchy.DisplayMode
+            Me.ParserHierarchies(MyParserHierarchy.UniqueName).DisplayLevel = MyParserHierarchy.DisplayLevel
 
             If MyParserHierarchy.ParserMemberProperties.Count > 0 then
 
@@ -143,7 +143,7 @@ Partial Public Class Parser
 
                 If not MyNewMemberProperty is nothing then
 
-                  Me.CurrentHierarchies(MyParserHierarchy.UniqueName).ParserMemberProperties.Add(MyNewMemberProperty)
+                  Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserMemberProperties.Add(MyNewMemberProperty)
 
                 End If
 
@@ -164,19 +164,19 @@ Partial Public Class Parser
     Dim MyParserHierarchies As ParserHierarchies = Nothing
     Dim MyParserFunction As ParserFunction
 
-    If Not (Me.CurrentHierarchies Is Nothing) AndAlso Me.CurrentHierarchies.Count > 0 Then
+    If Not (Me.ParserHierarchies Is Nothing) AndAlso Me.ParserHierarchies.Count > 0 Then
       ' The snapshot is taken before Isolate and Clear; it is the only source for the display
       ' settings and functions restored below.
-      MyParserHierarchies = Me.CurrentHierarchies.Clone(Me.CurrentHierarchies.HasFunctions, True)
+      MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.HasFunctions, True)
     End If
 
     mvarParserObjects = mvarParserObjects.Isolate(MyHierarchy.Name)
 
-    Me.CurrentHierarchies.Clear()
+    Me.ParserHierarchies.Clear()
 
     Me.RemoveWhereClause()
 
-    If Not (Me.CurrentHierarchies Is Nothing) AndAlso Me.CurrentHierarchies.Count > 0 Then
+    If Not (Me.ParserHierarchies Is Nothing) AndAlso Me.ParserHierarchies.Count > 0 Then
       Me.UpdateDisplayMode(MyParserHierarchies)
     End If
 
@@ -188,11 +188,11 @@ Partial Public Class Parser
         ' UniqueName.
         If (MyParserHierarchy.ParserFunctions.Count > 0) And (MyParserHierarchy.UniqueName = MyHierarchy.Name) then
 
-          If Not (Me.CurrentHierarchies(MyParserHierarchy.UniqueName) is nothing) then
+          If Not (Me.ParserHierarchies(MyParserHierarchy.UniqueName) is nothing) then
 
             For Each MyParserFunction In MyParserHierarchy.ParserFunctions
 
-              Me.CurrentHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(CType(MyParserFunction.Clone(), ParserFunction))
+              Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(CType(MyParserFunction.Clone(), ParserFunction))
 
             Next
 

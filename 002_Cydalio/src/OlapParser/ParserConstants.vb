@@ -29,7 +29,7 @@ Partial Public Class Parser
                         For Each setLevel In setHierarchy.Hierarchy.Levels
                             ' The Count check comes first so that the indexer is never used on an
                             ' empty collection, since AndAlso short-circuits.
-                            setFound = (setLevel.Properties.Count > 0 AndAlso setLevel.Properties(setProperty.Property) IsNot Nothing)
+                            setFound = (setLevel.LevelProperties.Count > 0 AndAlso setLevel.LevelProperties(setProperty.Property) IsNot Nothing)
                             ' A name is added once for each level that offers it, so the same name
                             ' can appear more than once.
                             If setFound Then setString.Add(setProperty.Property)

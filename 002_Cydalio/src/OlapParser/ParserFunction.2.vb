@@ -177,9 +177,9 @@ Partial Public Class ParserFunction
 
         If mvarParserMeasures.Count > 0 Then
             For Each MyMeasure In mvarParserMeasures
-                If MyMeasure.WithExpression <> "" Then
+                If MyMeasure.WithMemberExpression <> "" Then
                     ' Each definition is followed by "|", so two measures give "def1|def2|".
-                    mvarWithExpression = mvarWithExpression & MyMeasure.WithExpression & "|"
+                    mvarWithExpression = mvarWithExpression & MyMeasure.WithMemberExpression & "|"
                 End If
             Next
         End If

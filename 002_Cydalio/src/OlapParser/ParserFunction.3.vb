@@ -25,17 +25,17 @@ Partial Public Class ParserFunction
                 MyStrings = New Cydalio.Common.Strings.CPStrings
             End If
 
-            If MyMeasure.MyLevel Is Nothing Then
+            If MyMeasure.Level Is Nothing Then
                 Exit Sub
             End If
-            If MyMeasure.MyLevel.UserMeasureGroups(False) Is Nothing Then
+            If MyMeasure.Level.UserMeasureGroups(False) Is Nothing Then
                 Exit Sub
             End If
-            If MyMeasure.MyLevel.UserMeasureGroups(False).Count <= 0 Then
+            If MyMeasure.Level.UserMeasureGroups(False).Count <= 0 Then
                 Exit Sub
             End If
 
-            For Each MyMeasureGroup In MyMeasure.MyLevel.UserMeasureGroups(False)
+            For Each MyMeasureGroup In MyMeasure.Level.UserMeasureGroups(False)
                 If MyMeasureGroup.Measures(False).Count > 0 Then
                     For Each MyNewMeasure In MyMeasureGroup.Measures(False)
                         ' Exact, case-sensitive comparison that keeps the measure from being
@@ -73,11 +73,11 @@ Partial Public Class ParserFunction
             If MyCube Is Nothing Then
                 Exit Sub
             End If
-            If MyCube.MeasuresParentLevel Is Nothing Then
+            If MyCube.MeasureLevel Is Nothing Then
                 Exit Sub
             End If
 
-            MyLevel = MyCube.MeasuresParentLevel
+            MyLevel = MyCube.MeasureLevel
 
             If MyLevel.UserMeasureGroups(False) Is Nothing Then
                 Exit Sub

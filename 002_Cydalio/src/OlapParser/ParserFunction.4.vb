@@ -38,27 +38,27 @@ Partial Public Class ParserFunction
                             ' CBool accepts "True"/"False" in any case or a numeric string, where
                             ' zero is False. Any other text throws InvalidCastException. Empty
                             ' text keeps the property's default.
-                            MyPivotFunction.IsLocal = CBool(MyFunctionNode.InnerText)
+                            MyPivotFunction.FunctionIsLocal = CBool(MyFunctionNode.InnerText)
                         End If
                     Case "IsSort"
                         If Not String.IsNullOrEmpty(MyFunctionNode.InnerText) Then
-                            MyPivotFunction.IsSort = CBool(MyFunctionNode.InnerText)
+                            MyPivotFunction.FunctionIsSort = CBool(MyFunctionNode.InnerText)
                         End If
                     Case "ItemName"
                         If Not String.IsNullOrEmpty(MyFunctionNode.InnerText) Then
-                            MyPivotFunction.ItemName = MyFunctionNode.InnerText
+                            MyPivotFunction.FunctionItemName = MyFunctionNode.InnerText
                         End If
                     Case "Name"
                         If Not String.IsNullOrEmpty(MyFunctionNode.InnerText) Then
-                            MyPivotFunction.Name = MyFunctionNode.InnerText
+                            MyPivotFunction.FunctionName = MyFunctionNode.InnerText
                         End If
                     Case "StandardOrder"
                         If Not String.IsNullOrEmpty(MyFunctionNode.InnerText) Then
-                            MyPivotFunction.StandardOrder = CBool(MyFunctionNode.InnerText)
+                            MyPivotFunction.FunctionStandardOrder = CBool(MyFunctionNode.InnerText)
                         End If
                     Case "Expression"
                         If Not String.IsNullOrEmpty(MyFunctionNode.InnerText) Then
-                            MyPivotFunction.Expression = MyFunctionNode.InnerText
+                            MyPivotFunction.FunctionExpression = MyFunctionNode.InnerText
                         End If
                     Case "Tag"
                         ' The Tag element is only remembered here, and the last Tag wins. Its
@@ -109,7 +109,7 @@ Partial Public Class ParserFunction
                                         End Select
                                     Next MyKeyValueNode
                                     If MyParameter IsNot Nothing Then
-                                        MyPivotFunction.Parameters.Add(MyParameter)
+                                        MyPivotFunction.FunctionParameters.Add(MyParameter)
                                     End If
                                 End If
                             Next MyParameterNode
@@ -122,7 +122,7 @@ Partial Public Class ParserFunction
         ' ordered. A function with no Tag, or with a Name not listed below, gets no members
         ' attached.
         If MyPivotFunction IsNot Nothing AndAlso MyTagNode IsNot Nothing Then
-            Select Case MyPivotFunction.Name
+            Select Case MyPivotFunction.FunctionName
                 Case "DrilldownMemberTop", "DrilldownMemberTopWithFilter", "DrilldownMemberBottom", "DrilldownMemberBottomWithFilter"
                     MyPivotMemberNode = MyTagNode.SelectSingleNode("PivotMember")
                     ' A PivotMember element without children is treated as absent.

@@ -17,6 +17,16 @@ Namespace Common.Constants
         ''' <param name="MyWithMembers"></param>
         ''' <param name="MyWithMdx"></param>
         ''' <remarks></remarks>
+        ' Removes line breaks (and surrounding blanks) from both ends of an MDX piece.
+        Private Shared Function TrimCrLf(ByVal MyText As String) As String
+            Return MyText.Trim(" "c, ControlChars.Cr, ControlChars.Lf)
+        End Function
+
+        ' Removes the tab characters left in an MDX piece.
+        Private Shared Function RemoveTabs(ByVal MyText As String) As String
+            Return MyText.Replace(ControlChars.Tab, String.Empty)
+        End Function
+
         Public Shared Sub ExtractWithMembers(ByRef MyCube As Cube, ByRef MyWithMembers As PivotWithMembers, ByVal MyWithMdx As String)
 
             Dim MyServerType As OlapServerType = MyCube.Server.ServerType
@@ -110,8 +120,7 @@ Namespace Common.Constants
                                                 MyWithMember = New PivotWithMember
                                                 MyWithMember.Type = PivotWithMemberType.Measure
                                                 MyWithMember.Name = Trim(MyMemberName)
-                                                MyWithMember.Caption = Trim(MyMemberName)
-                                                MyWithMember.Definition = Trim(MyChars(k))
+                                                MyWithMember.Expression = Trim(MyChars(k))
 
                                                 ' When the piece does not end with a quote,
                                                 ' everything after the last quote is cut off and the
@@ -119,7 +128,7 @@ Namespace Common.Constants
                                                 ' quote is 10th from the end, Mid keeps the first 21
                                                 ' characters.
                                                 If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                    MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                    MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                 End If
 
                                                 MyWithMembers.Add(MyWithMember, True)
@@ -129,11 +138,10 @@ Namespace Common.Constants
                                                 MyWithMember = New PivotWithMember
                                                 MyWithMember.Type = PivotWithMemberType.Member
                                                 MyWithMember.Name = Trim(MyMemberName)
-                                                MyWithMember.Caption = Trim(MyMemberName)
-                                                MyWithMember.Definition = Trim(MyChars(k))
+                                                MyWithMember.Expression = Trim(MyChars(k))
 
                                                 If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                    MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                    MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                 End If
 
                                                 MyWithMembers.Add(MyWithMember, True)
@@ -163,11 +171,10 @@ Namespace Common.Constants
                                             MyWithMember = New PivotWithMember
                                             MyWithMember.Type = PivotWithMemberType.Set
                                             MyWithMember.Name = Trim(MySetName)
-                                            MyWithMember.Caption = Trim(MySetName)
-                                            MyWithMember.Definition = Trim(MyChars(k))
+                                            MyWithMember.Expression = Trim(MyChars(k))
 
                                             If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                             End If
 
                                             MyWithMembers.Add(MyWithMember, True)
@@ -183,9 +190,8 @@ Namespace Common.Constants
                                     ' A cache has no name in the query text, so a generated unique
                                     ' name serves as both Name and Caption. The definition is the
                                     ' piece without Trim.
-                                    MyWithMember.Name = GetUniqueName(False, True)
-                                    MyWithMember.Caption = MyWithMember.Name
-                                    MyWithMember.Definition = MyChars(k)
+                                    MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                    MyWithMember.Expression = MyChars(k)
                                     MyWithMembers.Add(MyWithMember, True)
 
                                 ElseIf InStr(MyChars(k), "CELL CALCULATION", CompareMethod.Text) = 1 Then 'Cell Calculation
@@ -194,9 +200,8 @@ Namespace Common.Constants
                                     MyWithMember.Type = PivotWithMemberType.CellCalculation
                                     ' Same rule as for caches: a generated name, and the piece
                                     ' without Trim as the definition.
-                                    MyWithMember.Name = GetUniqueName(False, True)
-                                    MyWithMember.Caption = MyWithMember.Name
-                                    MyWithMember.Definition = MyChars(k)
+                                    MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                    MyWithMember.Expression = MyChars(k)
                                     MyWithMembers.Add(MyWithMember, True)
 
                                 End If
@@ -287,8 +292,7 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Measure
                                                         MyWithMember.Name = Trim(MyMemberName)
-                                                        MyWithMember.Caption = Trim(MyMemberName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
                                                         MyWithMembers.Add(MyWithMember, True)
 
                                                     Else
@@ -296,8 +300,7 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Member
                                                         MyWithMember.Name = Trim(MyMemberName)
-                                                        MyWithMember.Caption = Trim(MyMemberName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
                                                         MyWithMembers.Add(MyWithMember, True)
 
                                                     End If
@@ -323,8 +326,7 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Measure
                                                         MyWithMember.Name = Trim(MyCaseName)
-                                                        MyWithMember.Caption = Trim(MyCaseName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
 
                                                         ' If the piece does not end with END, text after the
                                                         ' last END is cut off and the keyword is kept. For a
@@ -332,11 +334,11 @@ Namespace Common.Constants
                                                         ' at 6, Mid keeps 35 characters. With no END at all
                                                         ' InStr gives 0 and Mid keeps the whole piece.
                                                         If InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) + 1)
                                                         ElseIf InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) = 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)))
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)))
                                                         ElseIf InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                         End If
 
                                                         MyWithMembers.Add(MyWithMember, True)
@@ -346,15 +348,14 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Member
                                                         MyWithMember.Name = Trim(MyCaseName)
-                                                        MyWithMember.Caption = Trim(MyCaseName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
 
                                                         If InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) + 1)
                                                         ElseIf InStr(StrReverse(Trim(MyUpperToken)), StrReverse("END"), CompareMethod.Text) = 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)))
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)))
                                                         ElseIf InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                         End If
 
                                                         MyWithMembers.Add(MyWithMember, True)
@@ -377,11 +378,10 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Measure
                                                         MyWithMember.Name = Trim(MyQuotedName)
-                                                        MyWithMember.Caption = Trim(MyQuotedName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
 
                                                         If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                         End If
 
                                                         MyWithMembers.Add(MyWithMember, True)
@@ -391,11 +391,10 @@ Namespace Common.Constants
                                                         MyWithMember = New PivotWithMember
                                                         MyWithMember.Type = PivotWithMemberType.Member
                                                         MyWithMember.Name = Trim(MyQuotedName)
-                                                        MyWithMember.Caption = Trim(MyQuotedName)
-                                                        MyWithMember.Definition = Trim(MyChars(k))
+                                                        MyWithMember.Expression = Trim(MyChars(k))
 
                                                         If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                            MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                            MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                         End If
 
                                                         MyWithMembers.Add(MyWithMember, True)
@@ -431,8 +430,7 @@ Namespace Common.Constants
                                                     MyWithMember = New PivotWithMember
                                                     MyWithMember.Type = PivotWithMemberType.Set
                                                     MyWithMember.Name = Trim(MySetName)
-                                                    MyWithMember.Caption = Trim(MySetName)
-                                                    MyWithMember.Definition = Trim(MyChars(k))
+                                                    MyWithMember.Expression = Trim(MyChars(k))
                                                     MyWithMembers.Add(MyWithMember, True)
 
                                                 End If
@@ -449,11 +447,10 @@ Namespace Common.Constants
                                                     MyWithMember = New PivotWithMember
                                                     MyWithMember.Type = PivotWithMemberType.Set
                                                     MyWithMember.Name = Trim(MyQuotedSetName)
-                                                    MyWithMember.Caption = Trim(MyQuotedSetName)
-                                                    MyWithMember.Definition = Trim(MyChars(k))
+                                                    MyWithMember.Expression = Trim(MyChars(k))
 
                                                     If InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) <> 1 Then
-                                                        MyWithMember.Definition = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
+                                                        MyWithMember.Expression = Mid(MyChars(k), 1, Len(MyChars(k)) - InStr(StrReverse(Trim(MyChars(k))), "'", CompareMethod.Text) + 1)
                                                     End If
 
                                                     MyWithMembers.Add(MyWithMember, True)
@@ -466,18 +463,16 @@ Namespace Common.Constants
 
                                         MyWithMember = New PivotWithMember
                                         MyWithMember.Type = PivotWithMemberType.Cache
-                                        MyWithMember.Name = GetUniqueName(False, True)
-                                        MyWithMember.Caption = MyWithMember.Name
-                                        MyWithMember.Definition = MyChars(k)
+                                        MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                        MyWithMember.Expression = MyChars(k)
                                         MyWithMembers.Add(MyWithMember, True)
 
                                     ElseIf InStr(MyChars(k), "CELL CALCULATION", CompareMethod.Text) = 1 Then 'Cell Calculation
 
                                         MyWithMember = New PivotWithMember
                                         MyWithMember.Type = PivotWithMemberType.CellCalculation
-                                        MyWithMember.Name = GetUniqueName(False, True)
-                                        MyWithMember.Caption = MyWithMember.Name
-                                        MyWithMember.Definition = MyChars(k)
+                                        MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                        MyWithMember.Expression = MyChars(k)
                                         MyWithMembers.Add(MyWithMember, True)
 
                                     End If

@@ -169,10 +169,10 @@ Partial Public Class CVMember
 
                         ' When Filter is missing or returns an empty string, the result stays
                         ' empty.
-                        If Not Me.Filter Is Nothing Then
+                        If Not Me.SearchConditions Is Nothing Then
 
                             strFilterExpression = ""
-                            strFilterExpression = Me.Filter.GetExpression(strExpression & ".CHILDREN")
+                            strFilterExpression = Me.SearchConditions.GetExpression(strExpression & ".CHILDREN")
 
                             If Not String.IsNullOrEmpty(strFilterExpression) Then
                                 strExpression = strFilterExpression
@@ -184,9 +184,9 @@ Partial Public Class CVMember
 
                         ' Only an exact SearchConditions instance is used; any other Conditions
                         ' type is ignored.
-                        If Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType() Is GetType(SearchConditions) Then
+                        If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
 
-                            objSearchConditions = CType(Me.Conditions, SearchConditions)
+                            objSearchConditions = CType(Me.SearchConditions, SearchConditions)
                             strConditionExpression = objSearchConditions.GetDescendants(strExpression & ".CHILDREN", False)
 
                             If Not String.IsNullOrEmpty(strConditionExpression) Then
@@ -208,13 +208,13 @@ Partial Public Class CVMember
                 strLevelExpression = String.Empty
 
                 ' Filter takes precedence over Conditions; the two are not combined.
-                If Me.Filter IsNot Nothing AndAlso strExpression <> "" Then
+                If Me.SearchConditions IsNot Nothing AndAlso strExpression <> "" Then
 
-                    strLevelExpression = Me.Filter.GetExpression(strExpression)
+                    strLevelExpression = Me.SearchConditions.GetExpression(strExpression)
 
-                ElseIf Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType() Is GetType(SearchConditions) Then
+                ElseIf Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
 
-                    objLevelConditions = CType(Me.Conditions, SearchConditions)
+                    objLevelConditions = CType(Me.SearchConditions, SearchConditions)
                     strLevelExpression = objLevelConditions.GetDescendants(strExpression, False)
 
                 End If
@@ -270,12 +270,12 @@ Partial Public Class CVMember
 
                     Case MemberOption.Filter
 
-                        If Not Me.Filter Is Nothing Then
+                        If Not Me.SearchConditions Is Nothing Then
 
                             strChildExpression = String.Empty
                             ' The filter is applied to each range member's children inside
                             ' Generate, not to the range as a whole.
-                            strChildExpression = Me.Filter.GetExpression(objRangeMember.Hierarchy.UniqueName & ".CurrentMember.CHILDREN")
+                            strChildExpression = Me.SearchConditions.GetExpression(objRangeMember.Hierarchy.UniqueName & ".CurrentMember.CHILDREN")
 
                             If Not String.IsNullOrEmpty(strChildExpression) Then
 
@@ -318,7 +318,7 @@ Partial Public Class CVMember
 
                 strExpression = String.Empty
 
-                Select Case objChild.MemberOption
+                Select Case objChild.FunctionalOption
 
                     Case MemberOption.Children
 

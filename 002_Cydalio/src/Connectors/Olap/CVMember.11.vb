@@ -48,10 +48,10 @@ Partial Public Class CVMember
                 ' A Filter takes precedence over Conditions. When both are set, only the Filter is
                 ' applied to ALLMEMBERS.
                 strFilter = String.Empty
-                If Me.Filter IsNot Nothing AndAlso strCurrentMember <> "" Then
-                    strFilter = Me.Filter.GetMdx(strCurrentMember)
-                ElseIf Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType() Is GetType(SearchConditions) Then
-                    objFilterCond = CType(Me.Conditions, SearchConditions)
+                If Me.SearchConditions IsNot Nothing AndAlso strCurrentMember <> "" Then
+                    strFilter = Me.SearchConditions.GetMdx(strCurrentMember)
+                ElseIf Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                    objFilterCond = CType(Me.SearchConditions, SearchConditions)
                     strFilter = objFilterCond.GetMdx(strCurrentMember, False)
                 End If
 
@@ -103,17 +103,17 @@ Partial Public Class CVMember
                         strCurrentMember = strCurrentMember & ".LastSibling"
 
                     Case Cydalio.Olap.Data.MemberOption.Option_FilteredChildren
-                        If Not (Me.Filter Is Nothing) Then
+                        If Not (Me.SearchConditions Is Nothing) Then
                             strRealFilter = ""
-                            strRealFilter = Me.Filter.GetMdx(strCurrentMember & ".CHILDREN")
+                            strRealFilter = Me.SearchConditions.GetMdx(strCurrentMember & ".CHILDREN")
                             If Not String.IsNullOrEmpty(strRealFilter) Then
                                 strCurrentMember = strRealFilter
                             End If
                         End If
 
                     Case Cydalio.Olap.Data.MemberOption.Option_SearchedChildren
-                        If Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType() Is GetType(SearchConditions) Then
-                            objSubCond = CType(Me.Conditions, SearchConditions)
+                        If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                            objSubCond = CType(Me.SearchConditions, SearchConditions)
                             strSubCond = objSubCond.GetMdx(strCurrentMember & ".CHILDREN", False)
                             If Not String.IsNullOrEmpty(strSubCond) Then
                                 strCurrentMember = strSubCond
@@ -138,10 +138,10 @@ Partial Public Class CVMember
                 strCurrentMember = strCurrentMember & ".ALLMEMBERS"
 
                 strLevelFilter = String.Empty
-                If Me.Filter IsNot Nothing AndAlso strCurrentMember <> "" Then
-                    strLevelFilter = Me.Filter.GetMdx(strCurrentMember)
-                ElseIf Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType() Is GetType(SearchConditions) Then
-                    objLevelCond = CType(Me.Conditions, SearchConditions)
+                If Me.SearchConditions IsNot Nothing AndAlso strCurrentMember <> "" Then
+                    strLevelFilter = Me.SearchConditions.GetMdx(strCurrentMember)
+                ElseIf Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                    objLevelCond = CType(Me.SearchConditions, SearchConditions)
                     strLevelFilter = objLevelCond.GetMdx(strCurrentMember, False)
                 End If
 
@@ -184,9 +184,9 @@ Partial Public Class CVMember
                         End If
 
                     Case Cydalio.Olap.Data.MemberOption.Option_FilteredChildren
-                        If Not (Me.Filter Is Nothing) Then
+                        If Not (Me.SearchConditions Is Nothing) Then
                             strRangeFilter = String.Empty
-                            strRangeFilter = Me.Filter.GetMdx(objCVRangeMember.Hierarchy.UniqueName & ".CurrentMember.CHILDREN")
+                            strRangeFilter = Me.SearchConditions.GetMdx(objCVRangeMember.Hierarchy.UniqueName & ".CurrentMember.CHILDREN")
                             If Not String.IsNullOrEmpty(strRangeFilter) Then
                                 strMainFunc = "Generate (|"
                                 strMainFunc = strMainFunc & "{" & strCurrentMember & "},|"
@@ -226,7 +226,7 @@ Partial Public Class CVMember
                 ' expression for that step.
                 strCurrentMember = String.Empty
 
-                Select Case objCVMember.MemberOption
+                Select Case objCVMember.FunctionalOption
 
                     Case Cydalio.Olap.Data.MemberOption.Option_ChildrenMembers
                         strCurrentMember = strCurrentMember & "Generate (|"

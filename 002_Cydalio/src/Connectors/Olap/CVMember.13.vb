@@ -78,10 +78,10 @@ Partial Public Class CVMember
                 xml.Append(Replace("<MemberOption><![CDATA[XXX]]></MemberOption>", "XXX", mvarMemberOption.ToString))
                 ' UseGenerate and the period list are written only when at least one parallel
                 ' period exists. With none, both elements are absent.
-                If rangeMember.ParallelPeriods.Count > 0 Then
+                If rangeMember.CVParallelPeriods.Count > 0 Then
                     xml.Append(Replace("<UseGenerate><![CDATA[XXX]]></UseGenerate>", "XXX", CStr(rangeMember.UseGenerate)))
                     xml.Append("<CVParallelPeriods>")
-                    For Each period In rangeMember.ParallelPeriods
+                    For Each period In rangeMember.CVParallelPeriods
                         xml.Append("<CVParallelPeriod>")
                         xml.Append(Replace("<Level><![CDATA[XXX]]></Level>", "XXX", period.Level.UniqueName))
                         xml.Append(Replace("<Lag><![CDATA[XXX]]></Lag>", "XXX", CStr(period.Lag)))
@@ -140,8 +140,8 @@ Partial Public Class CVMember
 
                 xml.Append("<Child>")
                 ' Unlike the parent, a child always records its MemberOption, whatever its owner.
-                xml.Append(Replace("<MemberOption><![CDATA[XXX]]></MemberOption>", "XXX", child.MemberOption.ToString))
-                Select Case child.MemberOption
+                xml.Append(Replace("<MemberOption><![CDATA[XXX]]></MemberOption>", "XXX", child.FunctionalOption.ToString))
+                Select Case child.FunctionalOption
                     Case Global.Cydalio.Olap.Data.MemberOption.DescendantLevel
                         ' The child's DescendantLevel must be set for this option, or this line
                         ' throws.

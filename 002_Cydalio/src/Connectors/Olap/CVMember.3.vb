@@ -69,9 +69,9 @@ Namespace Connectors.Olap
                     Case MemberOption.Filter
                         ' The filter works on the member's children. An empty result from Apply
                         ' keeps the bare member name.
-                        If Me.Filter IsNot Nothing Then
+                        If Me.SearchConditions IsNot Nothing Then
                             childFilter = ""
-                            childFilter = Me.Filter.Apply(temp_mdx & ".CHILDREN")
+                            childFilter = Me.SearchConditions.Apply(temp_mdx & ".CHILDREN")
                             If Not String.IsNullOrEmpty(childFilter) Then
                                 temp_mdx = childFilter
                             End If
@@ -79,8 +79,8 @@ Namespace Connectors.Olap
                     Case MemberOption.MDXCriteria
                         ' This is an exact type match, so a type derived from SearchConditions is
                         ' skipped and the bare member name is returned.
-                        If Me.Criteria IsNot Nothing AndAlso Me.Criteria.GetType() Is GetType(SearchConditions) Then
-                            cb = CType(Me.Criteria, SearchConditions)
+                        If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                            cb = CType(Me.SearchConditions, SearchConditions)
                             criteriaMdx = cb.ReplaceText(temp_mdx & ".CHILDREN", False)
                             If Not String.IsNullOrEmpty(criteriaMdx) Then
                                 temp_mdx = criteriaMdx
@@ -114,7 +114,7 @@ Namespace Connectors.Olap
                             ' own option below is then skipped.
                             temp_mdx = String.Empty
 
-                            Select Case th.MemberOption
+                            Select Case th.FunctionalOption
                                 Case MemberOption.Children
                                     ' With UseGenerate, Generate returns each member of the
                                     ' running set together with its children. Without it, only
@@ -322,16 +322,16 @@ Namespace Connectors.Olap
                                 temp_mdx = temp_mdx & "}|"
                                 temp_mdx = temp_mdx & ")"
                             Case MemberOption.Filter
-                                If Me.Filter IsNot Nothing Then
+                                If Me.SearchConditions IsNot Nothing Then
                                     whereMdx = ""
-                                    whereMdx = Me.Filter.Apply(temp_mdx)
+                                    whereMdx = Me.SearchConditions.Apply(temp_mdx)
                                     If whereMdx <> "" Then
                                         temp_mdx = whereMdx
                                     End If
                                 End If
                             Case MemberOption.MDXCriteria
-                                If Me.Criteria IsNot Nothing AndAlso Me.Criteria.GetType() Is GetType(SearchConditions) Then
-                                    whereSearch = CType(Me.Criteria, SearchConditions)
+                                If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                                    whereSearch = CType(Me.SearchConditions, SearchConditions)
                                     ' The criteria receive the ancestor set, not its children. An
                                     ' empty result leaves temp_mdx empty.
                                     MyWhere = whereSearch.ReplaceText(firstItem, False)

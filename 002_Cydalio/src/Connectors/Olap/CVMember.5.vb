@@ -33,10 +33,10 @@ Namespace Connectors.Olap
 
             ' This is the default result. It is returned unchanged when Parent is set but
             ' GetParents yields Nothing or an empty list.
-            myFinalValue = MyMember.FormattedName
+            myFinalValue = MyMember.UniqueName
 
             If Me.Parent Is Nothing Then
-                myFinalValue = MyMember.FormattedName
+                myFinalValue = MyMember.UniqueName
                 ' For a hierarchy whose FormattedName is H, the start set is H with ".ALLMEMBERS"
                 ' appended.
                 myFinalValue = myFinalValue.AppendString(".ALLMEMBERS")
@@ -46,8 +46,8 @@ Namespace Connectors.Olap
                 ' only when Expression is Nothing.
                 If Me.Expression IsNot Nothing AndAlso myFinalValue <> "" Then
                     myCurrentValue = Me.Expression.GetUniqueName(myFinalValue)
-                ElseIf Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType Is GetType(SearchConditions) Then
-                    myConditions = CType(Me.Conditions, SearchConditions)
+                ElseIf Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType Is GetType(SearchConditions) Then
+                    myConditions = CType(Me.SearchConditions, SearchConditions)
                     myCurrentValue = myConditions.GetUniqueName(myFinalValue, False)
                 End If
 
@@ -78,7 +78,7 @@ Namespace Connectors.Olap
                             myStriped = myFinalValue
                             myFinalValue = String.Empty
 
-                            Select Case myParent.MemberOption
+                            Select Case myParent.FunctionalOption
                                 Case MemberOption.ChildrenMembers
                                     ' With UseGenerate, the step is evaluated per member of the
                                     ' incoming set. For a set S, the pieces appended are "Generate
@@ -211,56 +211,56 @@ Namespace Connectors.Olap
                                 ' case below builds around it, because myFinalValue was cleared
                                 ' just above.
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.CHILDREN|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.CHILDREN|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.Previous
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.PrevMember|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.PrevMember|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.Next
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.NextMember|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.NextMember|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.FirstChild
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.FirstChild|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.FirstChild|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.FirstSibling
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.FirstSibling|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.FirstSibling|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.LastChild
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.LastChild|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.LastChild|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
                             Case MemberOption.LastSibling
                                 myFinalValue = myFinalValue.AppendString("Generate (|")
                                 myFinalValue = myFinalValue.AppendString("{", CBeforeAllMembersValue, "},|")
-                                myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.LastSibling|")
+                                myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.LastSibling|")
                                 myFinalValue = myFinalValue.AppendString("}|")
                                 myFinalValue = myFinalValue.AppendString(")")
 
@@ -277,8 +277,8 @@ Namespace Connectors.Olap
                             ' CBeforeAllMembersValue. If it returns empty, the function returns an
                             ' empty string.
                             Case MemberOption.FilterChildren
-                                If Me.Conditions IsNot Nothing AndAlso Me.Conditions.GetType Is GetType(SearchConditions) Then
-                                    myConditions3 = CType(Me.Conditions, SearchConditions)
+                                If Me.SearchConditions IsNot Nothing AndAlso Me.SearchConditions.GetType Is GetType(SearchConditions) Then
+                                    myConditions3 = CType(Me.SearchConditions, SearchConditions)
                                     myConditionValue = myConditions3.GetUniqueName(CBeforeAllMembersValue, False)
                                     If Not String.IsNullOrEmpty(myConditionValue) Then
                                         myFinalValue = myConditionValue

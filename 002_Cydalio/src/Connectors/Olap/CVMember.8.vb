@@ -170,13 +170,13 @@ Namespace Connectors.Olap
             End Select
 
             ' UseGenerate is written only when at least one parallel period exists.
-            isValid = MyMember.ParallelPeriods.Count > 0
+            isValid = MyMember.CVParallelPeriods.Count > 0
             If isValid Then
                 'for UseGenerate
                 content.AppendLine("<UseGenerate><![CDATA[" & MyMember.UseGenerate & "]]></UseGenerate>")
 
                 content.AppendLine("<CVParallelPeriods>")
-                For Each cvpp In MyMember.ParallelPeriods
+                For Each cvpp In MyMember.CVParallelPeriods
                     content.AppendLine("<CVParallelPeriod>")
                     content.AppendLine("<Level><![CDATA[" & cvpp.Level.UniqueName & "]]></Level>")
                     content.AppendLine("<Lag><![CDATA[" & cvpp.Lag & "]]></Lag>")
@@ -195,8 +195,8 @@ Namespace Connectors.Olap
                 ' earlier child never carries into the next check.
                 For Each re In Me.Children
                     content.AppendLine("<Child>")
-                    content.AppendLine("<MemberOption><![CDATA[" & re.MemberOption.ToString & "]]></MemberOption>")
-                    Select Case re.MemberOption
+                    content.AppendLine("<MemberOption><![CDATA[" & re.FunctionalOption.ToString & "]]></MemberOption>")
+                    Select Case re.FunctionalOption
                         Case MemberOption.Level
                             content.AppendLine("<DescendantLevel><![CDATA[" & re.DescendantLevel.UniqueName & "]]></DescendantLevel>")
 

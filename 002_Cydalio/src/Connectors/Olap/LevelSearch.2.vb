@@ -41,7 +41,7 @@ Partial Public Class LevelSearch
                 End If
             Next
 
-            _CubeName = Trim(myStartLevel.ParentCube.Name)
+            _CubeName = Trim(myStartLevel.Cube.Name)
 
             _SearchMdx = ""
             _SearchMdx &= "SELECT" & vbNewLine
@@ -76,14 +76,14 @@ Partial Public Class LevelSearch
 
                     Select Case SearchConditions(_SearchCondition).ConditionType
                         Case SearchConditionTypeEnum.EqualTo
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.BeginsWith
                             _SearchMdx &= "Left" & vbNewLine
                             _SearchMdx &= "(" & vbNewLine
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
                             _SearchMdx &= ", " & vbNewLine
@@ -94,7 +94,7 @@ Partial Public Class LevelSearch
                         Case SearchConditionTypeEnum.EndsWith
                             _SearchMdx &= "Right" & vbNewLine
                             _SearchMdx &= "(" & vbNewLine
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
                             _SearchMdx &= ", " & vbNewLine
@@ -104,7 +104,7 @@ Partial Public Class LevelSearch
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """" & vbNewLine
                         Case SearchConditionTypeEnum.Contains
                             _SearchMdx &= "InStr" & vbNewLine & "(" & vbNewLine
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
                             _SearchMdx &= ", " & vbNewLine
@@ -112,22 +112,22 @@ Partial Public Class LevelSearch
                             _SearchMdx &= ")" & vbNewLine
                             _SearchMdx &= "> 0" & vbNewLine
                         Case SearchConditionTypeEnum.LessThan
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "<"
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.LessThanOrEqualTo
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "<="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.GreaterThan
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & ">"
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.GreaterThanOrEqualTo
-                            _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                            _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
                             _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & ">="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
@@ -156,7 +156,7 @@ Partial Public Class LevelSearch
 
                         Select Case CurrentProp.ConditionType
                             Case SearchConditionTypeEnum.EqualTo
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -166,7 +166,7 @@ Partial Public Class LevelSearch
                             Case SearchConditionTypeEnum.BeginsWith
                                 _SearchMdx &= "Left" & vbNewLine
                                 _SearchMdx &= "(" & vbNewLine
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -179,7 +179,7 @@ Partial Public Class LevelSearch
                             Case SearchConditionTypeEnum.EndsWith
                                 _SearchMdx &= "Right" & vbNewLine
                                 _SearchMdx &= "(" & vbNewLine
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -192,7 +192,7 @@ Partial Public Class LevelSearch
                             Case SearchConditionTypeEnum.Contains
                                 _SearchMdx &= "InStr" & vbNewLine
                                 _SearchMdx &= "(" & vbNewLine
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -202,7 +202,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= ")" & vbNewLine
                                 _SearchMdx &= "> 0" & vbNewLine
                             Case SearchConditionTypeEnum.LessThan
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -210,7 +210,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= "<"
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
                             Case SearchConditionTypeEnum.LessThanOrEqualTo
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -218,7 +218,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= "<="
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
                             Case SearchConditionTypeEnum.GreaterThan
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
@@ -226,7 +226,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= ">"
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
                             Case SearchConditionTypeEnum.GreaterThanOrEqualTo
-                                _SearchMdx &= myStartLevel.ParentHierarchy.UniqueName
+                                _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"

@@ -254,15 +254,15 @@ Partial Public Class LevelSearch
             j &= Resolution.ToString & vbCrLf
             j &= ")" & vbCrLf
 
-            ValueExists = myStartMember.Properties IsNot Nothing AndAlso myStartMember.Properties.Count > 0
+            ValueExists = myStartMember.MemberProperties IsNot Nothing AndAlso myStartMember.MemberProperties.Count > 0
             If ValueExists Then
                 ValuesList = ""
-                For i = 0 To myStartMember.Properties.Count - 1
+                For i = 0 To myStartMember.MemberProperties.Count - 1
                     ValueExists = ValuesList <> ""
                     If ValueExists Then
                         ValuesList &= "," & vbCrLf
                     End If
-                    ValuesList &= myStartMember.Name & ".[" & myStartMember.Properties(i).Name & "]"
+                    ValuesList &= myStartMember.Name & ".[" & myStartMember.MemberProperties(i).Name & "]"
                 Next
 
                 ValueExists = ValuesList <> ""

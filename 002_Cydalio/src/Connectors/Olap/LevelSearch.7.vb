@@ -450,13 +450,13 @@ Partial Public Class LevelSearch
                 mem = mem.ParentDimension
 
                 'PROP DEL NOMBRE DE LOS MUESTRAM EN MDX
-                If MyIncludeDimProp AndAlso hasPropertyConditions AndAlso mem.Properties IsNot Nothing _
-                    AndAlso mem.Properties.Count > 0 Then
+                If MyIncludeDimProp AndAlso hasPropertyConditions AndAlso mem.LevelProperties IsNot Nothing _
+                    AndAlso mem.LevelProperties.Count > 0 Then
                     ' This clause is added only when requested and when a property condition was
                     ' emitted, which never happens in Head or Tail mode.
                     Dim dimProps As String = String.Empty
                     Dim dimProp As LevelProperty
-                    For Each dimProp In mem.Properties
+                    For Each dimProp In mem.LevelProperties
                         If Not IsNull(dimProps) Then dimProps = dimProps + "," & vbNewLine
                         ' A separator goes before every item except the first. For example,
                         ' identifier [D] with properties A and B gives "[D].[A]," then "[D].[B]".

@@ -112,7 +112,7 @@ Partial Public Class CVMember
                         ' string.
                         sTemp = String.Empty
 
-                        Select Case parentMember.MemberOption
+                        Select Case parentMember.FunctionalOption
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionChildren
                                 'Set unique name:

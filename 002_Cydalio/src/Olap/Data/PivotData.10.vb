@@ -26,14 +26,14 @@ Namespace Olap.Data
       Dim MyColumnProperties As String = ""
 
 
-      If Me.Axes.Count > 0 Then
-        MyColumnHDR = GetAxisMDX(Me.Axes(0))
-        MyColumnProperties &= GetDimensionPropertiesMDX(Me.Axes(0), True)
+      If Me.PivotAxes.Count > 0 Then
+        MyColumnHDR = GetAxisMDX(Me.PivotAxes(0))
+        MyColumnProperties &= GetDimensionPropertiesMDX(Me.PivotAxes(0), True)
       End If
 
-      If Me.Axes.Count > 1 Then
-        MyRowHDR = GetAxisMDX(Me.Axes(1))
-        MyRowProperties &= GetDimensionPropertiesMDX(Me.Axes(1), True)
+      If Me.PivotAxes.Count > 1 Then
+        MyRowHDR = GetAxisMDX(Me.PivotAxes(1))
+        MyRowProperties &= GetDimensionPropertiesMDX(Me.PivotAxes(1), True)
       End If
 
 

@@ -34,10 +34,10 @@ Partial Public Class PivotData
 
         Dim WHEREString As String = ""
 
-        If Me.Filters.Count > 0 Then
-            For Each Filter As PivotFilter In Me.Filters
+        If Me.PivotFilters.Count > 0 Then
+            For Each Filter As PivotFilter In Me.PivotFilters
                 ''Build where clause where field is in filter and filters is either=or'd or between 
-                If Filter.Enabled AndAlso Filter.Hierarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.Expression) Then
+                If Filter.Enabled AndAlso Filter.Heirarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.Expression) Then
                     If WHEREString <> "" Then
                         'Add Or to WHERE clause
                         WHEREString &= " ,|"
@@ -161,13 +161,13 @@ Partial Public Class PivotData
             WhereString &= MyIncludeFilter
         End If
 
-        If Me.Filters Is Nothing Then
+        If Me.PivotFilters Is Nothing Then
             Return WhereString
-        ElseIf Me.Filters.Count <= 0 Then
+        ElseIf Me.PivotFilters.Count <= 0 Then
             Return WhereString
         End If
 
-        For Each Filter As PivotFilter In Me.Filters
+        For Each Filter As PivotFilter In Me.PivotFilters
             ''Build where clause where field is in filter and filters is either=or'd or between 
             If Me.IncludeFilterNames.Contains(Filter.Expression) Then
                 If WhereString <> "" Then
@@ -201,32 +201,32 @@ Partial Public Class PivotData
         ' Cleared first so that repeated calls rebuild the list instead of adding to it.
         Me.DistinctHierarchies.Clear()
 
-        If Me.Axes.Count <= 0 Then
+        If Me.PivotAxes.Count <= 0 Then
             Exit Sub
         End If
 
         'Get distinct heirarchies from both axes
-        If Not Me.Axes(0).Hierarchies Is Nothing AndAlso Me.Axes(0).Hierarchies.Count > 0 Then
+        If Not Me.PivotAxes(0).Hierarchies Is Nothing AndAlso Me.PivotAxes(0).Hierarchies.Count > 0 Then
             ' Names are added in order: row axis, then column axis, then enabled included filters.
-            For Each RowHierarchy In Me.Axes(0).Hierarchies
+            For Each RowHierarchy In Me.PivotAxes(0).Hierarchies
                 Me.DistinctHierarchies.Add(RowHierarchy.Hierarchy.UniqueName)
             Next
         End If
 
-        If Not Me.Axes(1).Hierarchies Is Nothing AndAlso Me.Axes(1).Hierarchies.Count > 0 Then
-            For Each ColHierarchy In Me.Axes(1).Hierarchies
+        If Not Me.PivotAxes(1).Hierarchies Is Nothing AndAlso Me.PivotAxes(1).Hierarchies.Count > 0 Then
+            For Each ColHierarchy In Me.PivotAxes(1).Hierarchies
                 Me.DistinctHierarchies.Add(ColHierarchy.Hierarchy.UniqueName)
             Next
         End If
 
-        If Me.Filters.Count <= 0 Then
+        If Me.PivotFilters.Count <= 0 Then
             Exit Sub
         End If
 
-        For Each Filter As PivotFilter In Me.Filters
+        For Each Filter As PivotFilter In Me.PivotFilters
             ' Uses the same filter test as GetWhereClause, minus the hierarchy match.
             If Filter.Enabled AndAlso Me.IncludeFilterNames.Contains(Filter.Expression) Then
-                Me.DistinctHierarchies.Add(Filter.Hierarchy.UniqueName)
+                Me.DistinctHierarchies.Add(Filter.Heirarchy.UniqueName)
             End If
         Next
 

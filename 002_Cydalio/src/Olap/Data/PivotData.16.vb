@@ -43,32 +43,32 @@ Namespace Olap.Data
                             ' start 2, three levels all get 2 and the next hierarchy starts at 3.
                             ' Otherwise each level gets its own index, 2, 3 and 4, and the next
                             ' hierarchy starts at 5.
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                         Next
                         MyLevelIndex += 1
                     Else
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                             MyLevelIndex += 1
                         Next
                     End If
-                    If Not MyHierarchy.Hierarchy.IsMeasures Then
+                    If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
                         ' Measures and ragged balanced hierarchies skip ValidateLevels.
                         If MyHierarchy.Hierarchy.Structure <> HierarchyStructureEnum.RaggedBalanced Then
                             MyHierarchy.ValidateLevels()
                         End If
                     End If
-                    MyHierarchy.HierarchyIndex = MyFirstAxisHierarchyIndex
+                    MyHierarchy.Index = MyFirstAxisHierarchyIndex
                     MyFirstAxisHierarchyIndex += 1
                     ' Only the first measures hierarchy found sets the position, and the row axis
                     ' is scanned first. A lone measures hierarchy has index 0 and so counts as
                     ' First, not Last. With three hierarchies and measures at index 1, the
                     ' position is Intermediate.
-                    If mvarMeasurePosition = MeasurePositionEnum.Undefined AndAlso MyHierarchy.Hierarchy.IsMeasures Then
-                        If MyHierarchy.HierarchyIndex = 0 Then
+                    If mvarMeasurePosition = MeasurePositionEnum.Undefined AndAlso MyHierarchy.Hierarchy.IsMeasureHierarchy Then
+                        If MyHierarchy.Index = 0 Then
                             mvarMeasurePosition = MeasurePositionEnum.First
-                        ElseIf MyHierarchy.HierarchyIndex = Me.PivotAxes(0).PivotHierarchies.Count - 1 Then
+                        ElseIf MyHierarchy.Index = Me.PivotAxes(0).PivotHierarchies.Count - 1 Then
                             mvarMeasurePosition = MeasurePositionEnum.Last
                         Else
                             mvarMeasurePosition = MeasurePositionEnum.Intermediate
@@ -85,28 +85,28 @@ Namespace Olap.Data
                     If MyHierarchy.DisplayMode = PivotDisplayMode.Simple Then
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                         Next
                         MyLevelIndex += 1
                     Else
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                             MyLevelIndex += 1
                         Next
                     End If
-                    If Not MyHierarchy.Hierarchy.IsMeasures Then
+                    If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
                         If MyHierarchy.Hierarchy.Structure <> HierarchyStructureEnum.RaggedBalanced Then
                             MyHierarchy.ValidateLevels()
                         End If
                     End If
                     ' Hierarchy indices restart at 0 on each axis.
-                    MyHierarchy.HierarchyIndex = MySecondAxisHierarchyIndex
+                    MyHierarchy.Index = MySecondAxisHierarchyIndex
                     MySecondAxisHierarchyIndex += 1
-                    If mvarMeasurePosition = MeasurePositionEnum.Undefined AndAlso MyHierarchy.Hierarchy.IsMeasures Then
-                        If MyHierarchy.HierarchyIndex = 0 Then
+                    If mvarMeasurePosition = MeasurePositionEnum.Undefined AndAlso MyHierarchy.Hierarchy.IsMeasureHierarchy Then
+                        If MyHierarchy.Index = 0 Then
                             mvarMeasurePosition = MeasurePositionEnum.First
-                        ElseIf MyHierarchy.HierarchyIndex = Me.PivotAxes(1).PivotHierarchies.Count - 1 Then
+                        ElseIf MyHierarchy.Index = Me.PivotAxes(1).PivotHierarchies.Count - 1 Then
                             mvarMeasurePosition = MeasurePositionEnum.Last
                         Else
                             mvarMeasurePosition = MeasurePositionEnum.Intermediate
@@ -124,13 +124,13 @@ Namespace Olap.Data
                     If MyHierarchy.DisplayMode = PivotDisplayMode.Simple Then
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                         Next
                         MyLevelIndex += 1
                     Else
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                             MyLevelIndex += 1
                         Next
                     End If
@@ -143,13 +143,13 @@ Namespace Olap.Data
                     If MyHierarchy.DisplayMode = PivotDisplayMode.Simple Then
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                         Next
                         MyLevelIndex += 1
                     Else
                         For Each MyPivotLevel In MyHierarchy.PivotLevels
                             MyPivotLevel.PivotHierarchy = MyHierarchy
-                            MyPivotLevel.LevelIndex = MyLevelIndex
+                            MyPivotLevel.Index = MyLevelIndex
                             MyLevelIndex += 1
                         Next
                     End If

@@ -103,14 +103,14 @@ Partial Public Class PivotData
       If Me.MeasureInFilter Then
         Return PivotAxisIndex.AxisIndexFilter
       End If
-      If Me.Axes.Count > 0 Then
-        lvarFixedColumns = Me.Axes(0).IsFixed
+      If Me.PivotAxes.Count > 0 Then
+        lvarFixedColumns = Me.PivotAxes(0).IsFixed
       End If
       If lvarFixedColumns Then
         Return PivotAxisIndex.AxisIndexColumn
       End If
-      If Me.Axes.Count > 1 Then
-        lvarFixedRows = Me.Axes(1).IsFixed
+      If Me.PivotAxes.Count > 1 Then
+        lvarFixedRows = Me.PivotAxes(1).IsFixed
       End If
       If lvarFixedRows Then
         Return PivotAxisIndex.AxisIndexRow
@@ -143,11 +143,11 @@ Partial Public Class PivotData
       If Me.Columns IsNot Nothing AndAlso Me.Columns.Count > 0 Then
         Me.Columns.CleanUp()
       End If
-      If Me.Filters IsNot Nothing AndAlso Me.Filters.Count > 0 Then
-        Me.Filters.CleanUp()
+      If Me.PivotFilters IsNot Nothing AndAlso Me.PivotFilters.Count > 0 Then
+        Me.PivotFilters.CleanUp()
       End If
-      If Me.Axes IsNot Nothing AndAlso Me.Axes.Count > 0 Then
-        For Each lvarPivotAxis As PivotAxis In Me.Axes
+      If Me.PivotAxes IsNot Nothing AndAlso Me.PivotAxes.Count > 0 Then
+        For Each lvarPivotAxis As PivotAxis In Me.PivotAxes
           lvarPivotAxis.SelectedMembers.CleanUp()
         Next
       End If
@@ -213,16 +213,16 @@ Partial Public Class PivotData
     Else
       ' Each level of each hierarchy on Axes(1) adds one fixed column, so hierarchies with 2 and 1
       ' levels give 3.
-      If Me.Axes.Count > 1 AndAlso Me.Axes(1).SelectedMembers.Count > 0 Then
-        For Each lvarPivotHierarchy In Me.Axes(1).SelectedMembers
-          lvarCount += lvarPivotHierarchy.Levels.Count
+      If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).SelectedMembers.Count > 0 Then
+        For Each lvarPivotHierarchy In Me.PivotAxes(1).SelectedMembers
+          lvarCount += lvarPivotHierarchy.PivotLevels.Count
         Next
       End If
       lvarDisplayModeChecked = MyCheckHierarchyDisplayMode
       If lvarDisplayModeChecked Then
-        If Me.Axes.Count > 1 AndAlso Me.Axes(1).SelectedMembers.Count > 0 Then
-          For Each lvarPivotHierarchy In Me.Axes(1).SelectedMembers
-            For Each lvarPivotLevel In lvarPivotHierarchy.Levels
+        If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).SelectedMembers.Count > 0 Then
+          For Each lvarPivotHierarchy In Me.PivotAxes(1).SelectedMembers
+            For Each lvarPivotLevel In lvarPivotHierarchy.PivotLevels
               lvarCount = lvarPivotLevel.DataOnlyCellCount
             Next
           Next

@@ -17,8 +17,8 @@ Namespace Olap.Data
         Public ReadOnly Property IsColumnPivotEnabled() As Boolean
             Get
                 ' AndAlso skips indexing PivotAxes(1) when fewer than two axes exist.
-                If PivotAxes.Count > 1 AndAlso PivotAxes(1).Hierarchies.Count > 0 Then
-                    For Each hierarchy As PivotHierarchy In PivotAxes(1).Hierarchies
+                If PivotAxes.Count > 1 AndAlso PivotAxes(1).PivotHierarchies.Count > 0 Then
+                    For Each hierarchy As PivotHierarchy In PivotAxes(1).PivotHierarchies
                         If hierarchy.VisibleFields.Count > 0 Then
                             Return True
                         End If

@@ -37,7 +37,7 @@ Partial Public Class PivotData
                 wColumn = Nothing
                 For Each wColumn In PivotAxes(0).PivotHierarchies
                     If wColumn.PivotLevels.Count > 0 Then
-                        wColumnLevel = wColumn.PivotLevels.GetLevel(MyUniqueName)
+                        wColumnLevel = wColumn.PivotLevels.Item(MyUniqueName)
                     End If
                     ' The first hierarchy holding the name wins, so later duplicates are never
                     ' reached.
@@ -45,11 +45,11 @@ Partial Public Class PivotData
                 Next
 
                 If wColumnLevel Is Nothing AndAlso MyAddLevel Then
-                    wCubeColumnLevel = mvarCube.GetLevel(MyUniqueName)
+                    wCubeColumnLevel = mvarCube.LevelFromUniqueName(MyUniqueName)
                     If wCubeColumnLevel IsNot Nothing Then
                         ' Reuse the axis hierarchy with the same unique name so the new level
                         ' joins its own hierarchy.
-                        wColumn = PivotAxes(0).PivotHierarchies.GetHierarchy(wCubeColumnLevel.Hierarchy.UniqueName)
+                        wColumn = PivotAxes(0).PivotHierarchies.Item(wCubeColumnLevel.Hierarchy.UniqueName)
                         If wColumn Is Nothing Then
                             wHierarchy = wCubeColumnLevel.Hierarchy
                             wColumn = New PivotHierarchy(wHierarchy, MyPivotAxis)
@@ -58,7 +58,7 @@ Partial Public Class PivotData
                         wColumn.PivotLevels.Add(wColumnLevel)
                         ' A single level needs no ordering. With two or more, the new level is
                         ' appended last and must be re-sorted.
-                        If wColumn.PivotLevels.Count > 1 Then wColumn.SortLevels()
+                        If wColumn.PivotLevels.Count > 1 Then wColumn.ArrangeLevels()
                         Return wColumnLevel
                     End If
                 End If
@@ -72,22 +72,22 @@ Partial Public Class PivotData
                 wRow = Nothing
                 For Each wRow In PivotAxes(1).PivotHierarchies
                     If wRow.PivotLevels.Count > 0 Then
-                        wRowLevel = wRow.PivotLevels.GetLevel(MyUniqueName)
+                        wRowLevel = wRow.PivotLevels.Item(MyUniqueName)
                     End If
                     If wRowLevel IsNot Nothing Then Return wRowLevel
                 Next
 
                 If wRowLevel Is Nothing AndAlso MyAddLevel Then
-                    wCubeRowLevel = mvarCube.GetLevel(MyUniqueName)
+                    wCubeRowLevel = mvarCube.LevelFromUniqueName(MyUniqueName)
                     If wCubeRowLevel IsNot Nothing Then
-                        wRow = PivotAxes(1).PivotHierarchies.GetHierarchy(wCubeRowLevel.Hierarchy.UniqueName)
+                        wRow = PivotAxes(1).PivotHierarchies.Item(wCubeRowLevel.Hierarchy.UniqueName)
                         If wRow Is Nothing Then
                             wHierarchy = wCubeRowLevel.Hierarchy
                             wRow = New PivotHierarchy(wHierarchy, MyPivotAxis)
                         End If
                         wRowLevel = New PivotLevel(wCubeRowLevel)
                         wRow.PivotLevels.Add(wRowLevel)
-                        If wRow.PivotLevels.Count > 1 Then wRow.SortLevels()
+                        If wRow.PivotLevels.Count > 1 Then wRow.ArrangeLevels()
                         Return wRowLevel
                     End If
                 End If
@@ -102,15 +102,15 @@ Partial Public Class PivotData
                 wNewColumn = Nothing
                 For Each wNewColumn In PivotAxes(0).PivotHierarchies
                     If wNewColumn.PivotLevels.Count > 0 Then
-                        wNewColumnLevel = wNewColumn.PivotLevels.GetLevel(MyUniqueName)
+                        wNewColumnLevel = wNewColumn.PivotLevels.Item(MyUniqueName)
                     End If
                     If wNewColumnLevel IsNot Nothing Then Return wNewColumnLevel
                 Next
 
                 If wNewColumnLevel Is Nothing AndAlso MyAddLevel Then
-                    wCubeNewColumnLevel = mvarCube.GetLevel(MyUniqueName)
+                    wCubeNewColumnLevel = mvarCube.LevelFromUniqueName(MyUniqueName)
                     If wCubeNewColumnLevel IsNot Nothing Then
-                        wNewColumn = PivotAxes(0).PivotHierarchies.GetHierarchy(wCubeNewColumnLevel.Hierarchy.UniqueName)
+                        wNewColumn = PivotAxes(0).PivotHierarchies.Item(wCubeNewColumnLevel.Hierarchy.UniqueName)
                         If wNewColumn Is Nothing Then
                             wHierarchy = wCubeNewColumnLevel.Hierarchy
                             ' MyPivotAxis is Undefined here, so the axis is given explicitly.
@@ -118,7 +118,7 @@ Partial Public Class PivotData
                         End If
                         wNewColumnLevel = New PivotLevel(wCubeNewColumnLevel)
                         wNewColumn.PivotLevels.Add(wNewColumnLevel)
-                        If wNewColumn.PivotLevels.Count > 1 Then wNewColumn.SortLevels()
+                        If wNewColumn.PivotLevels.Count > 1 Then wNewColumn.ArrangeLevels()
                         Return wNewColumnLevel
                     End If
                 End If
@@ -130,22 +130,22 @@ Partial Public Class PivotData
                 wNewRow = Nothing
                 For Each wNewRow In PivotAxes(1).PivotHierarchies
                     If wNewRow.PivotLevels.Count > 0 Then
-                        wNewRowLevel = wNewRow.PivotLevels.GetLevel(MyUniqueName)
+                        wNewRowLevel = wNewRow.PivotLevels.Item(MyUniqueName)
                     End If
                     If wNewRowLevel IsNot Nothing Then Return wNewRowLevel
                 Next
 
                 If wNewRowLevel Is Nothing AndAlso MyAddLevel Then
-                    wCubeNewRowLevel = mvarCube.GetLevel(MyUniqueName)
+                    wCubeNewRowLevel = mvarCube.LevelFromUniqueName(MyUniqueName)
                     If wCubeNewRowLevel IsNot Nothing Then
-                        wNewRow = PivotAxes(1).PivotHierarchies.GetHierarchy(wCubeNewRowLevel.Hierarchy.UniqueName)
+                        wNewRow = PivotAxes(1).PivotHierarchies.Item(wCubeNewRowLevel.Hierarchy.UniqueName)
                         If wNewRow Is Nothing Then
                             wHierarchy = wCubeNewRowLevel.Hierarchy
                             wNewRow = New PivotHierarchy(wHierarchy, PivotAxisIndex.AxisIndexRow)
                         End If
                         wNewRowLevel = New PivotLevel(wCubeNewRowLevel)
                         wNewRow.PivotLevels.Add(wNewRowLevel)
-                        If wNewRow.PivotLevels.Count > 1 Then wNewRow.SortLevels()
+                        If wNewRow.PivotLevels.Count > 1 Then wNewRow.ArrangeLevels()
                         Return wNewRowLevel
                     End If
                 End If

@@ -17,9 +17,9 @@ Partial Public Class PivotData
     Public ReadOnly Property IsMemberPropertyDefined() As Boolean Implements IPivotData.IsMemberPropertyDefined
         Get
             If Me.PivotAxes.Count > 0 AndAlso Me.PivotAxes(0).Items.Count > 0 Then
-                IsMemberPropertyDefined = Me.PivotAxes(0).IsMemberPropertyDefined
+                IsMemberPropertyDefined = Me.PivotAxes(0).IsPropertiesDefined
             ElseIf Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).Items.Count > 0 Then
-                IsMemberPropertyDefined = Me.PivotAxes(1).IsMemberPropertyDefined
+                IsMemberPropertyDefined = Me.PivotAxes(1).IsPropertiesDefined
             End If
         End Get
     End Property

@@ -77,7 +77,7 @@ Namespace Olap.Data
                                 _MDX &= "}|"
                                 _MDX &= ")|"
 
-                            ElseIf _DimensionIndex = Me.PivotAxes(0).Hierarchies.Count Then
+                            ElseIf _DimensionIndex = Me.PivotAxes(0).PivotHierarchies.Count Then
                                 _MDX &= "CrossJoin|"
                                 _MDX &= "(|"
                                 _MDX &= "{|"
@@ -99,7 +99,7 @@ Namespace Olap.Data
                                 ' B, C AND POSITION 1 THE LIST IS A, NEW, B, C. A POSITION ABOVE
                                 ' THE COUNT OR BELOW ZERO NEVER MATCHES, SO THE NEW SET IS LEFT
                                 ' OUT.
-                                For _Index As Integer = 0 To Me.PivotAxes(0).Hierarchies.Count - 1
+                                For _Index As Integer = 0 To Me.PivotAxes(0).PivotHierarchies.Count - 1
                                     If _Index = MyDimensionPosition Then
                                         _SetAxis0 = String.Empty
                                         _SetAxis0 &= "{|"
@@ -112,7 +112,7 @@ Namespace Olap.Data
                                     _SetAxis0 &= "(|"
                                     _SetAxis0 &= Me.PivotAxes(0).SetExpression & "|"
                                     _SetAxis0 &= ",|"
-                                    _SetAxis0 &= Me.PivotAxes(0).Hierarchies(_Index).UniqueName & "|"
+                                    _SetAxis0 &= Me.PivotAxes(0).PivotHierarchies(_Index).UniqueName & "|"
                                     _SetAxis0 &= ")|"
                                     _AxisExpression.Add(_SetAxis0)
                                 Next
@@ -236,7 +236,7 @@ Namespace Olap.Data
                                 _MDX &= "}|"
                                 _MDX &= ")|"
 
-                            ElseIf _DimensionIndex = Me.PivotAxes(1).Hierarchies.Count Then
+                            ElseIf _DimensionIndex = Me.PivotAxes(1).PivotHierarchies.Count Then
                                 _MDX &= "CrossJoin|"
                                 _MDX &= "(|"
                                 _MDX &= "{|"
@@ -255,7 +255,7 @@ Namespace Olap.Data
 
                                 ' THE INSERTION WORKS AS ON THE COLUMN AXIS. WITH ROW HIERARCHIES
                                 ' A, B, C AND POSITION 2 THE LIST IS A, B, NEW, C.
-                                For _Index As Integer = 0 To Me.PivotAxes(1).Hierarchies.Count - 1
+                                For _Index As Integer = 0 To Me.PivotAxes(1).PivotHierarchies.Count - 1
                                     If _Index = MyDimensionPosition Then
                                         _SetAxis1 = String.Empty
                                         _SetAxis1 &= "{|"
@@ -268,7 +268,7 @@ Namespace Olap.Data
                                     _SetAxis1 &= "(|"
                                     _SetAxis1 &= Me.PivotAxes(1).SetExpression & "|"
                                     _SetAxis1 &= ",|"
-                                    _SetAxis1 &= Me.PivotAxes(1).Hierarchies(_Index).UniqueName & "|"
+                                    _SetAxis1 &= Me.PivotAxes(1).PivotHierarchies(_Index).UniqueName & "|"
                                     _SetAxis1 &= ")|"
                                     _SetAxis.Add(_SetAxis1)
                                 Next
