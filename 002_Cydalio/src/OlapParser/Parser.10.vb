@@ -21,10 +21,10 @@ Namespace OlapParser
                     ' An object whose hierarchy key is not in mvarParserHierarchies is skipped
                     ' like one without a hierarchy.
                     objParserHierarchy = mvarParserHierarchies(mvarParserObjects(i).ParserHierarchy.Key)
-                    If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.Key = MyHierarchy.Key Then
+                    If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         'Insert the replacement in front of the first object of the hierarchy
                         mvarParserObjects.Insert(i, MyReplaceObject)
-                        strParserKey = objParserHierarchy.Key
+                        strParserKey = objParserHierarchy.UniqueName
                         ' Stop at the first match. The insert shifts every later object one place
                         ' right, and the loop's upper bound was fixed before the insert.
                         Exit For
@@ -38,7 +38,7 @@ Namespace OlapParser
                 ' The whole-hierarchy removal is used only when the replacement belongs to a
                 ' different hierarchy. A replacement with the same key goes through duplicate
                 ' removal instead.
-                If MyHierarchy.Key = MyReplaceObject.ParserHierarchy.Key Then
+                If MyHierarchy.UniqueName = MyReplaceObject.ParserHierarchy.UniqueName Then
                     mvarParserObjects = mvarParserObjects.RemoveDuplicates(MyReplaceObject)
                 Else
                     mvarParserObjects = mvarParserObjects.RemoveHierarchy(strParserKey)
@@ -50,7 +50,7 @@ Namespace OlapParser
             ' The copy must be taken before Clear, because it is the only source for restoring
             ' functions after the rebuild.
             If Not ParserHierarchies Is Nothing AndAlso ParserHierarchies.Count > 0 Then
-                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.HasParserFunctions, True)
+                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.IsFunctionDefined, True)
             End If
 
             'Rebuild the hierarchies
@@ -63,19 +63,19 @@ Namespace OlapParser
             SynchronizeParserHierarchies(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
-            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.HasParserFunctions Then
+            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then
                 For Each objClonedHierarchy As ParserHierarchy In objParserHierarchies
                     ' The replaced or removed hierarchy is skipped, so its old functions are not
                     ' carried over. `And` evaluates both sides, so ParserFunctions must not be
                     ' Nothing.
-                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.Key = MyHierarchy.Key Then
+                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         ' A hierarchy that no longer exists after the rebuild loses its saved
                         ' functions.
-                        If Not ParserHierarchies(objClonedHierarchy.Key) Is Nothing Then
+                        If Not ParserHierarchies(objClonedHierarchy.UniqueName) Is Nothing Then
                             For Each objParserFunction In objClonedHierarchy.ParserFunctions
                                 ' A clone is added, not the saved instance, so the rebuilt
                                 ' hierarchy does not hold the copy's objects.
-                                ParserHierarchies(objClonedHierarchy.Key).ParserFunctions.Add(objParserFunction.Clone())
+                                ParserHierarchies(objClonedHierarchy.UniqueName).ParserFunctions.Add(objParserFunction.Clone())
                             Next
                         End If
                     End If
@@ -96,10 +96,10 @@ Namespace OlapParser
             For i = 0 To mvarParserObjects.Count - 1
                 If Not mvarParserObjects(i).ParserHierarchy Is Nothing Then
                     objParserHierarchy = mvarParserHierarchies(mvarParserObjects(i).ParserHierarchy.Key)
-                    If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.Key = MyHierarchy.Key Then
+                    If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         'Insert the replacements in front of the first object of the hierarchy
                         mvarParserObjects.InsertRange(i, MyReplaceObjects)
-                        strParserKey = objParserHierarchy.Key
+                        strParserKey = objParserHierarchy.UniqueName
                         Exit For
                     End If
                 End If
@@ -108,7 +108,7 @@ Namespace OlapParser
             If Not String.IsNullOrEmpty(strParserKey) Then
                 ' Only the first replacement object decides which branch runs. The collection must
                 ' be non-empty, and its first object must have a ParserHierarchy.
-                If MyHierarchy.Key = MyReplaceObjects(0).ParserHierarchy.Key Then
+                If MyHierarchy.UniqueName = MyReplaceObjects(0).ParserHierarchy.Key Then
                     mvarParserObjects = mvarParserObjects.RemoveDuplicates(MyReplaceObjects)
                 Else
                     mvarParserObjects = mvarParserObjects.RemoveHierarchy(strParserKey)
@@ -118,7 +118,7 @@ Namespace OlapParser
             'Keep a copy of the current hierarchies
             objParserHierarchies = Nothing
             If Not ParserHierarchies Is Nothing AndAlso ParserHierarchies.Count > 0 Then
-                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.HasParserFunctions, True)
+                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.IsFunctionDefined, True)
             End If
 
             'Rebuild the hierarchies
@@ -130,12 +130,12 @@ Namespace OlapParser
             SynchronizeParserHierarchies(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
-            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.HasParserFunctions Then
+            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then
                 For Each objClonedHierarchy As ParserHierarchy In objParserHierarchies
-                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.Key = MyHierarchy.Key Then
-                        If Not ParserHierarchies(objClonedHierarchy.Key) Is Nothing Then
+                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.UniqueName = MyHierarchy.UniqueName Then
+                        If Not ParserHierarchies(objClonedHierarchy.UniqueName) Is Nothing Then
                             For Each objParserFunction In objClonedHierarchy.ParserFunctions
-                                ParserHierarchies(objClonedHierarchy.Key).ParserFunctions.Add(objParserFunction.Clone())
+                                ParserHierarchies(objClonedHierarchy.UniqueName).ParserFunctions.Add(objParserFunction.Clone())
                             Next
                         End If
                     End If
@@ -154,10 +154,10 @@ Namespace OlapParser
             ' The copy is taken before the objects are removed, and no function of the removed
             ' hierarchy is restored.
             If Not ParserHierarchies Is Nothing AndAlso ParserHierarchies.Count > 0 Then
-                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.HasParserFunctions, True)
+                objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.IsFunctionDefined, True)
             End If
 
-            mvarParserObjects = mvarParserObjects.RemoveHierarchy(MyHierarchy.Key)
+            mvarParserObjects = mvarParserObjects.RemoveHierarchy(MyHierarchy.UniqueName)
 
             'Rebuild the hierarchies
             ParserHierarchies.Clear()
@@ -168,12 +168,12 @@ Namespace OlapParser
             SynchronizeParserHierarchies(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
-            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.HasParserFunctions Then
+            If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then
                 For Each objClonedHierarchy As ParserHierarchy In objParserHierarchies
-                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.Key = MyHierarchy.Key Then
-                        If Not ParserHierarchies(objClonedHierarchy.Key) Is Nothing Then
+                    If objClonedHierarchy.ParserFunctions.Count > 0 And Not objClonedHierarchy.UniqueName = MyHierarchy.UniqueName Then
+                        If Not ParserHierarchies(objClonedHierarchy.UniqueName) Is Nothing Then
                             For Each objParserFunction In objClonedHierarchy.ParserFunctions
-                                ParserHierarchies(objClonedHierarchy.Key).ParserFunctions.Add(objParserFunction.Clone())
+                                ParserHierarchies(objClonedHierarchy.UniqueName).ParserFunctions.Add(objParserFunction.Clone())
                             Next
                         End If
                     End If
@@ -194,7 +194,7 @@ Namespace OlapParser
             bExists = False
             If Not ParserHierarchies Is Nothing AndAlso ParserHierarchies.Count > 0 Then
                 For Each objExistingParserObject In ParserHierarchies
-                    If objExistingParserObject.Key = MyParserObject.Key Then
+                    If objExistingParserObject.UniqueName = MyParserObject.UniqueName Then
                         bExists = True
                         Exit For
                     End If

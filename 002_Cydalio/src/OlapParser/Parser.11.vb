@@ -25,18 +25,18 @@ Partial Public Class Parser
         Dim HierarchyExists As Boolean
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.HasFunctions, True)
+            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             'Add parse objects to hierarchy
-            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
+            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
                     If MyHierarchy.ParserFunctions.Count > 0 Then
-                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
+                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.UniqueName) Is Nothing)
                         If HierarchyExists Then
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
                         End If
                     End If
@@ -66,7 +66,7 @@ Partial Public Class Parser
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The snapshot is taken before Reset and the rebuild so that the previous functions
             ' can be copied back afterwards. If there were no hierarchies, it stays Nothing.
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.HasFunctions, True)
+            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Reset()
@@ -83,18 +83,18 @@ Partial Public Class Parser
             Call ReparseMissingHierarchies(MyCompoundHierarchy)
 
             'Add parse objects to hierarchy
-            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
+            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
                     If MyHierarchy.ParserFunctions.Count > 0 Then
                         ' Functions are restored only into hierarchies whose key still exists
                         ' after the rebuild. Functions of hierarchies that vanished are dropped.
-                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
+                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.UniqueName) Is Nothing)
                         If HierarchyExists Then
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
                                 ' Each function is cloned, so the rebuilt hierarchy does not hold
                                 ' the same function objects as the snapshot.
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
                         End If
 
@@ -116,7 +116,7 @@ Partial Public Class Parser
         Dim MyCompoundHierarchy As Cydalio.OlapParser.ParserHierarchies = Nothing
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.HasFunctions, True)
+            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Reset()
@@ -130,14 +130,14 @@ Partial Public Class Parser
             Call ReparseMissingHierarchies(MyCompoundHierarchy)
 
             'Add parse objects to hierarchy
-            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
+            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
                 For Each MyHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
                     If MyHierarchy.ParserFunctions.Count > 0 Then
-                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.Key) Is Nothing)
+                        HierarchyExists = Not (Me.ParserHierarchies.Item(MyHierarchy.UniqueName) Is Nothing)
                         If HierarchyExists Then
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                DirectCast(Me.ParserHierarchies.Item(MyHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
                         End If
                     End If
@@ -174,7 +174,7 @@ Partial Public Class Parser
 
                 ' A parser object whose hierarchy key is not in mvarParserHierarchies gives
                 ' Nothing here and is skipped.
-                If Not MyParserHierarchy Is Nothing AndAlso MyParserHierarchy.Key = MyHierarchy.UniqueName Then
+                If Not MyParserHierarchy Is Nothing AndAlso MyParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
 
                     If Not MyAddBefore Then
                         mvarParserObjects.Insert(MyParserObjectIndex + 1, MyReplaceObject)
@@ -182,7 +182,7 @@ Partial Public Class Parser
                         mvarParserObjects.Insert(MyParserObjectIndex, MyReplaceObject)
                     End If
 
-                    MyHierarchyName = MyParserHierarchy.Key
+                    MyHierarchyName = MyParserHierarchy.UniqueName
                     ' Exit For is required because inserting shifts later items. When adding
                     ' before, the matched object moves to the next index and would match again,
                     ' giving a second insert.
@@ -199,7 +199,7 @@ Partial Public Class Parser
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The snapshot is taken after the insert, so it reflects the hierarchies from before
             ' the new object is built in.
-            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.HasFunctions, True)
+            MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
         Me.ParserHierarchies.Reset()
@@ -210,19 +210,19 @@ Partial Public Class Parser
 
             Call ReparseMissingHierarchies(MyCompoundHierarchy)
 
-            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.HasFunctions Then
+            If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
 
                 'Add parse objects to hierarchy
                 For Each MyClonedHierarchy As Cydalio.OlapParser.ParserHierarchy In MyCompoundHierarchy
 
                     If MyClonedHierarchy.ParserFunctions.Count > 0 Then
 
-                        MyHierarchyExists = Not (Me.ParserHierarchies.Item(MyClonedHierarchy.Key) Is Nothing)
+                        MyHierarchyExists = Not (Me.ParserHierarchies.Item(MyClonedHierarchy.UniqueName) Is Nothing)
 
                         If MyHierarchyExists Then
 
                             For Each MyFunction As Cydalio.OlapParser.ParserFunction In MyClonedHierarchy.ParserFunctions
-                                DirectCast(Me.ParserHierarchies.Item(MyClonedHierarchy.Key), Cydalio.OlapParser.ParserHierarchy).Functions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
+                                DirectCast(Me.ParserHierarchies.Item(MyClonedHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy).ParserFunctions.Add(DirectCast(MyFunction.Clone(), Cydalio.OlapParser.ParserFunction))
                             Next
 
                         End If

@@ -163,7 +163,7 @@ Partial Public Class Parser
 			MyWhere = MyWhere & ")|"
 		End If
 
-		Me.mvarSelectMdx = FormatMdx(MyWhere)
+		Me.mvarSelectMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyWhere)
 		MyBooleanGlobal = True
 
 		Return MyBooleanGlobal
@@ -200,7 +200,7 @@ Partial Public Class Parser
 			MyBooleanLoop = False
 		End If
 
-		MyString = FormatMdx(MyString)
+		MyString = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyString)
 		Return MyString
 	End Function
 
@@ -270,7 +270,7 @@ Partial Public Class Parser
 			End If
 		Next
 
-		MyString = FormatMdx(MyString)
+		MyString = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyString)
 
 		Return MyString
 

@@ -21,12 +21,12 @@ Partial Public Class Parser
 
 			For Each Obj As ParserObject In mvarParserObjects
 				' Hierarchies are matched by UniqueName, not by reference.
-				If Obj IsNot Nothing AndAlso Obj.MyParserHierarchy IsNot Nothing AndAlso Obj.ParserHierarchy.UniqueName = MyParserHierarchy.UniqueName Then
-					If Obj.MyParserObjectEnum = ParserObjectEnum.CalculatedSet Then
+				If Obj IsNot Nothing AndAlso Obj.ParserHierarchy IsNot Nothing AndAlso Obj.ParserHierarchy.UniqueName = MyParserHierarchy.UniqueName Then
+					If Obj.Type = ParserObjectEnum.CalculatedSet Then
 						' The exact type must match, so subclasses of CalculatedSet are not
 						' returned.
-						If Obj.P_Object IsNot Nothing AndAlso Obj.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
-							myReturn.Add(CType(Obj.P_Object, Cydalio.Connectors.Olap.CalculatedSet))
+						If Obj.ServerObject IsNot Nothing AndAlso Obj.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
+							myReturn.Add(CType(Obj.ServerObject, Cydalio.Connectors.Olap.CalculatedSet))
 						End If
 					End If
 				End If

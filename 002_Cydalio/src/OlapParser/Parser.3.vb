@@ -42,11 +42,11 @@ Partial Public Class Parser
         MySwitch1 = False
 
         For Each MyParserObject In mvarParserObjects
-            If MyParserObject Is Nothing OrElse MyParserObject.Hierarchy Is Nothing Then Continue For
+            If MyParserObject Is Nothing OrElse MyParserObject.ParserHierarchy Is Nothing Then Continue For
             ' Objects on the same hierarchy share one ParserHierarchy, looked up by UniqueName, so
             ' their members collect in a single Items list.
-            mvarParserHierarchies.AddIfNotExists(MyParserObject.Hierarchy)
-            MyNonFlattenedHierarchy = mvarParserHierarchies(MyParserObject.Hierarchy.UniqueName)
+            mvarParserHierarchies.AddIfNotExists(MyParserObject.ParserHierarchy)
+            MyNonFlattenedHierarchy = mvarParserHierarchies(MyParserObject.ParserHierarchy.UniqueName)
             If MyNonFlattenedHierarchy Is Nothing Then Continue For
             MyHierarchyItemText = ""
 
@@ -59,36 +59,36 @@ Partial Public Class Parser
             MyHierarchyItemText = MyParserObject.GetDisplayText
             MyHierarchyName = MyParserObject.Caption
             Select Case MyParserObject.Type
-                Case OlapObjectEnum.Hierarchy
+                Case ParserObjectEnum.Hierarchy
                     MyParserObjectType = ParserObjectEnum.Hierarchy
-                Case OlapObjectEnum.Level
+                Case ParserObjectEnum.Level
                     MyParserObjectType = ParserObjectEnum.Level
-                Case OlapObjectEnum.Member
+                Case ParserObjectEnum.Member
                     MyParserObjectType = ParserObjectEnum.Member
-                Case OlapObjectEnum.Measure
+                Case ParserObjectEnum.Measure
                     MyParserObjectType = ParserObjectEnum.Measure
                     ' The exact type match means only a Measure itself, not a derived type,
                     ' passes; only user-defined measures supply an expression.
-                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(Measure) Then
-                        MySwitch = ((CType(MyParserObject.TheObject, Measure)).MeasureScope = MeasureScopeEnum.UserDefined)
-                        If MySwitch Then MyFunction = CType(MyParserObject.TheObject, Measure).WithMemberExpression
+                    If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(Measure) Then
+                        MySwitch = ((CType(MyParserObject.ServerObject, Measure)).MeasureScope = MeasureScopeEnum.UserDefined)
+                        If MySwitch Then MyFunction = CType(MyParserObject.ServerObject, Measure).WithMemberExpression
                     End If
-                Case OlapObjectEnum.MeasureGroup
+                Case ParserObjectEnum.MeasureGroup
                     MyParserObjectType = ParserObjectEnum.MeasureGroup
-                Case OlapObjectEnum.KPIMember
+                Case ParserObjectEnum.KPIMember
                     MyParserObjectType = ParserObjectEnum.KPIMember
-                Case OlapObjectEnum.PivotMember
+                Case ParserObjectEnum.PivotMember
                     MyParserObjectType = ParserObjectEnum.PivotMember
-                Case OlapObjectEnum.CVMember
+                Case ParserObjectEnum.CVMember
                     MyParserObjectType = ParserObjectEnum.CVMember
-                Case OlapObjectEnum.PivotMeasure
+                Case ParserObjectEnum.PivotMeasure
                     MyParserObjectType = ParserObjectEnum.PivotMeasure
-                Case OlapObjectEnum.CalculatedMember
+                Case ParserObjectEnum.CalculatedMember
                     MyParserObjectType = ParserObjectEnum.CalculatedMember
-                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CalculatedMember) Then
+                    If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CalculatedMember) Then
                         ' Non-normal calculated members are never counted and carry no expression
                         ' here; the flag defers them to ProcessSpecialMembers after the loop.
-                        MySwitch = Not ((CType(MyParserObject.TheObject, CalculatedMember)).Type = CalculatedMemberType.Normal)
+                        MySwitch = Not ((CType(MyParserObject.ServerObject, CalculatedMember)).Type = CalculatedMemberType.Normal)
                         If MySwitch Then
                             IsMemberVisible = False
                             MySwitch1 = True
@@ -96,32 +96,32 @@ Partial Public Class Parser
 
                             ' For normal calculated members, AllowCount follows IsMDXFunction
                             ' rather than staying true.
-                            IsMemberVisible = CType(MyParserObject.TheObject, CalculatedMember).IsMDXFunction
+                            IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedMember).IsMDXFunction
 
-                            MyFunction = CType(MyParserObject.TheObject, CalculatedMember).WithMemberExpression(Nothing, "", "", Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
+                            MyFunction = CType(MyParserObject.ServerObject, CalculatedMember).WithMemberExpression(Nothing, "", "", Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
 
                         End If
 
 
                     End If
 
-                Case OlapObjectEnum.CalculatedSet
+                Case ParserObjectEnum.CalculatedSet
                     MyParserObjectType = ParserObjectEnum.CalculatedSet
-                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CalculatedSet) Then
-                        MyFunction = CType(MyParserObject.TheObject, CalculatedSet).CalculatedSetExpression
-                        IsMemberVisible = CType(MyParserObject.TheObject, CalculatedSet).IsMdxFunction
+                    If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CalculatedSet) Then
+                        MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).CalculatedSetExpression
+                        IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedSet).IsMdxFunction
                     End If
-                Case OlapObjectEnum.CVRangeMember
+                Case ParserObjectEnum.CVRangeMember
                     MyParserObjectType = ParserObjectEnum.CVRangeMember
-                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(CVRangeMember) Then
-                        MyFunction = CType(MyParserObject.TheObject, CVRangeMember).RangeFormula
+                    If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CVRangeMember) Then
+                        MyFunction = CType(MyParserObject.ServerObject, CVRangeMember).RangeFormula
                     End If
-                Case OlapObjectEnum.CVTimeMember
+                Case ParserObjectEnum.CVTimeMember
                     MyParserObjectType = ParserObjectEnum.CVTimeMember
-                    If MyParserObject.TheObject Is Nothing Then Exit Select
-                    If MyParserObject.TheObject.GetType IsNot GetType(CVTimeMember) Then Exit Select
+                    If MyParserObject.ServerObject Is Nothing Then Exit Select
+                    If MyParserObject.ServerObject.GetType IsNot GetType(CVTimeMember) Then Exit Select
                     Dim MyCVTimeMember As CVTimeMember
-                    MyCVTimeMember = MyParserObject.TheObject
+                    MyCVTimeMember = MyParserObject.ServerObject
                     ' When both start and end parallel periods exist, only the start option is
                     ' checked, and GetParallelPeriod is used. The end option matters only when
                     ' there is no start period.
@@ -138,18 +138,18 @@ Partial Public Class Parser
                             MyFunction = MyCVTimeMember.GetParallelEndPeriod()
                         End If
                     End If
-                Case OlapObjectEnum.CVMdxMember
+                Case ParserObjectEnum.CVMdxMember
                     MyParserObjectType = ParserObjectEnum.CVMdxMember
-                Case OlapObjectEnum.NamedSet
+                Case ParserObjectEnum.NamedSet
                     MyParserObjectType = ParserObjectEnum.NamedSet
-                    If MyParserObject.TheObject IsNot Nothing AndAlso MyParserObject.TheObject.GetType() Is GetType(NamedSet) Then
+                    If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(NamedSet) Then
                         Dim MyNamedSet As NamedSet
-                        MyNamedSet = MyParserObject.TheObject
+                        MyNamedSet = MyParserObject.ServerObject
                         ' For a named set spanning several hierarchies, the other hierarchies are
                         ' registered with no items so they appear in the list. The member itself
                         ' goes only under the object's own hierarchy.
-                        If MyNamedSet.Hierarchies.Count > 1 Then
-                            For Each MyHierarchy In MyNamedSet.Hierarchies
+                        If MyNamedSet.Heirarchies.Count > 1 Then
+                            For Each MyHierarchy In MyNamedSet.Heirarchies
                                 MySwitch = Not String.Equals(MyHierarchy.UniqueName, MyNonFlattenedHierarchy.Hierarchy.UniqueName)
                                 If MySwitch Then mvarParserHierarchies.AddIfNotExists(New ParserHierarchy(MyHierarchy))
                             Next
@@ -158,7 +158,7 @@ Partial Public Class Parser
                         ' Global named sets get no WithExpression; only other scopes carry their
                         ' expression on the member.
                         MySwitch = Not (MyNamedSet.ScopeType = NamedSetScopeType.Global)
-                        If MySwitch Then MyFunction = MyNamedSet.NamedSetExpression
+                        If MySwitch Then MyFunction = MyNamedSet.SetExpression
                     End If
                 Case Else
 

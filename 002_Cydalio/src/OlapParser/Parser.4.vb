@@ -21,7 +21,7 @@ Namespace OlapParser
             ' The snapshot must be taken before RemoveAll. Otherwise the functions would be gone
             ' by the time they are copied back.
             If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-                LHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.HasParserFunctions, True)
+                LHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
             End If
 
             Me.ParserHierarchies.RemoveAll()
@@ -42,7 +42,7 @@ Namespace OlapParser
             Dim LParserFunction As ParserFunction
             Dim LParserFunctions As List(Of ParserFunction)
 
-            If Not LHierarchies Is Nothing AndAlso LHierarchies.Count > 0 AndAlso LHierarchies.HasParserFunctions Then
+            If Not LHierarchies Is Nothing AndAlso LHierarchies.Count > 0 AndAlso LHierarchies.IsFunctionDefined Then
 
                 For Each Hi In LHierarchies
 

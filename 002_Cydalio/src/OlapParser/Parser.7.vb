@@ -326,7 +326,7 @@ Namespace OlapParser
 
                 ' Fragments use | as a separator throughout. FormatMdx runs once, on the fully
                 ' assembled text.
-                mvarSelectMdx = FormatMdx(mvarSelectMdx)
+                mvarSelectMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(mvarSelectMdx)
 
             End If
 

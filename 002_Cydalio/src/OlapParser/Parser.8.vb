@@ -284,7 +284,7 @@ Partial Public Class Parser
 
             End Select
 
-            mvarSelectMdx = FormatMdx(mvarSelectMdx)
+            mvarSelectMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(mvarSelectMdx)
 
         End If
 

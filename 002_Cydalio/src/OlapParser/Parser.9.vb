@@ -46,7 +46,7 @@ Partial Public Class Parser
 
       ' The collection-level HasFunctions flag must be set and this hierarchy must have functions;
       ' otherwise its members go in a plain set in braces.
-      If mvarParserHierarchies.HasFunctions AndAlso mvarParserHierarchies(IntCounter2).ParserFunctions.Count > 0 Then
+      If mvarParserHierarchies.IsFunctionDefined AndAlso mvarParserHierarchies(IntCounter2).ParserFunctions.Count > 0 Then
 
         mvarSelectMdx &= mvarParserHierarchies(IntCounter2).ToStringWithFunctions()
         mvarSelectMdx &= "|"
@@ -98,7 +98,7 @@ Partial Public Class Parser
 
     If Not String.IsNullOrEmpty(mvarSelectMdx) Then
 
-      mvarSelectMdx = FormatMdx(mvarSelectMdx)
+      mvarSelectMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(mvarSelectMdx)
 
     End If
 
@@ -167,7 +167,7 @@ Partial Public Class Parser
     If Not (Me.ParserHierarchies Is Nothing) AndAlso Me.ParserHierarchies.Count > 0 Then
       ' The snapshot is taken before Isolate and Clear; it is the only source for the display
       ' settings and functions restored below.
-      MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.HasFunctions, True)
+      MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
     End If
 
     mvarParserObjects = mvarParserObjects.Isolate(MyHierarchy.Name)
@@ -180,7 +180,7 @@ Partial Public Class Parser
       Me.UpdateDisplayMode(MyParserHierarchies)
     End If
 
-    If Not (MyParserHierarchies Is Nothing) AndAlso MyParserHierarchies.Count > 0 AndAlso MyParserHierarchies.HasFunctions Then
+    If Not (MyParserHierarchies Is Nothing) AndAlso MyParserHierarchies.Count > 0 AndAlso MyParserHierarchies.IsFunctionDefined Then
 
       For Each MyParserHierarchy As ParserHierarchy in MyParserHierarchies
 

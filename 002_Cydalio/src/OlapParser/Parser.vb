@@ -242,7 +242,7 @@ Partial Public Class Parser
                 AndAlso myParserObject.ParserHierarchy IsNot Nothing _
                 AndAlso myParserObject.ParserHierarchy.UniqueName = MyParserHierarchy.UniqueName _
                 Then
-                    If myParserObject.ParserObjectEnum = ParserObjectEnum.CalculatedMember Then
+                    If myParserObject.Type = ParserObjectEnum.CalculatedMember Then
                         ' This is an exact type check, so objects of a type derived from
                         ' CalculatedMember are left out even when flagged as calculated members.
                         If myParserObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then

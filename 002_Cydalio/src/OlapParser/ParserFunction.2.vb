@@ -36,7 +36,7 @@ Partial Public Class ParserFunction
         If Parameters.Count <= 0 Then Exit Sub
         MyParameter = Parameters(0)
         If MyParameter Is Nothing Then Exit Sub
-        If String.IsNullOrEmpty(MyParameter.Value) Then Exit Sub
+        If String.IsNullOrEmpty(MyParameter.ValueExpression) Then Exit Sub
 
         MyWithString = String.Empty
         MyWithString = MyParameter.WithMembers
@@ -104,9 +104,9 @@ Partial Public Class ParserFunction
             MyParameter = Parameters(0)
         End If
 
-        If MyParameter IsNot Nothing AndAlso MyParameter.Value IsNot Nothing Then
-            If Not String.Equals(MyParameter.Value, String.Empty) Then
-                MyUserMeasure = MyParameter.Value
+        If MyParameter IsNot Nothing AndAlso MyParameter.ValueExpression IsNot Nothing Then
+            If Not String.Equals(MyParameter.ValueExpression, String.Empty) Then
+                MyUserMeasure = MyParameter.ValueExpression
             End If
         End If
         If MyUserMeasure = "" Then Exit Sub

@@ -129,7 +129,7 @@ Partial Public Class ParserFunction
                     If MyPivotMemberNode IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes.Count > 0 Then
                         MyUniqueNameNode = MyPivotMemberNode.SelectSingleNode("UniqueName")
                         If MyUniqueNameNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyUniqueNameNode.InnerText) Then
-                            MyMember = MyCube.GetMember(MyUniqueNameNode.InnerText)
+                            MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             ' A member the cube cannot resolve is skipped without error, and the
                             ' function is still returned with no member for this Tag.
                             If MyMember IsNot Nothing Then
@@ -155,7 +155,7 @@ Partial Public Class ParserFunction
                     If MyPivotMemberNode IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes.Count > 0 Then
                         MyUniqueNameNode = MyPivotMemberNode.SelectSingleNode("UniqueName")
                         If MyUniqueNameNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyUniqueNameNode.InnerText) Then
-                            MyMember = MyCube.GetMember(MyUniqueNameNode.InnerText)
+                            MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
                                 MyPivotFunction.Add(MyPivotMember)
@@ -169,7 +169,7 @@ Partial Public Class ParserFunction
                     If MyPivotMemberNode IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes.Count > 0 Then
                         MyUniqueNameNode = MyPivotMemberNode.SelectSingleNode("UniqueName")
                         If MyUniqueNameNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyUniqueNameNode.InnerText) Then
-                            MyMember = MyCube.GetMember(MyUniqueNameNode.InnerText)
+                            MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
                                 MyDescendantLevelNode = MyPivotMemberNode.SelectSingleNode("DescendantLevel")
@@ -177,7 +177,7 @@ Partial Public Class ParserFunction
                                     ' Descendant cases store the bare Level on the Tag, while
                                     ' drill-up and isolate store a PivotLevel, so code reading Tag
                                     ' must check which type it holds.
-                                    MyLevel = MyCube.GetLevel(MyDescendantLevelNode.InnerText)
+                                    MyLevel = MyCube.LevelFromUniqueName(MyDescendantLevelNode.InnerText)
                                     If MyLevel IsNot Nothing Then
                                         MyPivotMember.Tag = MyLevel
                                     End If
@@ -194,12 +194,12 @@ Partial Public Class ParserFunction
                     If MyPivotMemberNode IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes.Count > 0 Then
                         MyUniqueNameNode = MyPivotMemberNode.SelectSingleNode("UniqueName")
                         If MyUniqueNameNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyUniqueNameNode.InnerText) Then
-                            MyMember = MyCube.GetMember(MyUniqueNameNode.InnerText)
+                            MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
                                 MyPivotLevelNode = MyPivotMemberNode.SelectSingleNode("PivotLevel")
                                 If MyPivotLevelNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyPivotLevelNode.InnerText) Then
-                                    MyLevel = MyCube.GetLevel(MyPivotLevelNode.InnerText)
+                                    MyLevel = MyCube.LevelFromUniqueName(MyPivotLevelNode.InnerText)
                                     If MyLevel IsNot Nothing Then
                                         ' The level is wrapped with the same axis index as the
                                         ' member it belongs to.
@@ -217,7 +217,7 @@ Partial Public Class ParserFunction
                     If MyPivotMemberNode IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes IsNot Nothing AndAlso MyPivotMemberNode.ChildNodes.Count > 0 Then
                         MyUniqueNameNode = MyPivotMemberNode.SelectSingleNode("UniqueName")
                         If MyUniqueNameNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyUniqueNameNode.InnerText) Then
-                            MyMember = MyCube.GetMember(MyUniqueNameNode.InnerText)
+                            MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
                                 MyPivotFunction.Add(MyPivotMember)

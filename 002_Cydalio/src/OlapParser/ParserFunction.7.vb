@@ -23,26 +23,26 @@ Namespace OlapParser
             If bIsTopFunction Then
                 bHasParameters = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
                 If bHasParameters Then
-                    If Me.FunctionParameters(0).Value = "" Then
+                    If Me.FunctionParameters(0).ValueExpression = "" Then
                         ' An empty Value falls back to the member's unique name, so Member must be
                         ' set whenever Value is empty.
                         FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
                     Else
-                        FunctionTemplate &= Me.FunctionParameters(0).Value
+                        FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                     End If
                     ' The count follows the set. For example, Value "X" with Operand "10" gives
                     ' "X, 10".
                     FunctionTemplate &= ", "
-                    FunctionTemplate &= Me.FunctionParameters(0).Operand
+                    FunctionTemplate &= Me.FunctionParameters(0).Operator
                 End If
 
             ElseIf JustFirstItemName = "Head" OrElse JustFirstItemName = "Tail" Then
                 bHasParameters = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
                 If bHasParameters Then
-                    If Me.FunctionParameters(0).Value = "" Then
+                    If Me.FunctionParameters(0).ValueExpression = "" Then
                         FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
                     Else
-                        FunctionTemplate &= Me.FunctionParameters(0).Value
+                        FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                     End If
                 End If
 
@@ -63,21 +63,21 @@ Namespace OlapParser
                     ' parameters. With three or more, no direction is appended.
                     Select Case Me.FunctionParameters.Count - 1
                         Case 0
-                            If Me.FunctionParameters(0).Value = "BDESC" Then
+                            If Me.FunctionParameters(0).ValueExpression = "BDESC" Then
                                 FunctionTemplate &= ", BDESC"
-                            ElseIf Me.FunctionParameters(0).Value = "DESC" Then
+                            ElseIf Me.FunctionParameters(0).ValueExpression = "DESC" Then
                                 FunctionTemplate &= ", DESC"
-                            ElseIf Me.FunctionParameters(0).Value = "ASC" Then
+                            ElseIf Me.FunctionParameters(0).ValueExpression = "ASC" Then
                                 FunctionTemplate &= ", ASC"
                             Else
                                 FunctionTemplate &= ", BASC"
                             End If
                         Case 1
-                            If Me.FunctionParameters(1).Value = "BDESC" Then
+                            If Me.FunctionParameters(1).ValueExpression = "BDESC" Then
                                 FunctionTemplate &= ", BDESC"
-                            ElseIf Me.FunctionParameters(1).Value = "DESC" Then
+                            ElseIf Me.FunctionParameters(1).ValueExpression = "DESC" Then
                                 FunctionTemplate &= ", DESC"
-                            ElseIf Me.FunctionParameters(1).Value = "ASC" Then
+                            ElseIf Me.FunctionParameters(1).ValueExpression = "ASC" Then
                                 FunctionTemplate &= ", ASC"
                             Else
                                 FunctionTemplate &= ", BASC"
@@ -105,7 +105,7 @@ Namespace OlapParser
                         strExpression = "NOT (" & Replace(strExpression, "|", " OR ") & ")"
                         FunctionTemplate = vbCrLf & strExpression
                     Else
-                        FunctionTemplate &= Me.FunctionParameters(0).Operand
+                        FunctionTemplate &= Me.FunctionParameters(0).Operator
 
                         ' Operators not listed here add no text, so the operand and value run
                         ' together.
@@ -126,10 +126,10 @@ Namespace OlapParser
                                 FunctionTemplate &= " <> "
                         End Select
 
-                        If Me.FunctionParameters(0).Value = "" Then
+                        If Me.FunctionParameters(0).ValueExpression = "" Then
                             FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
                         Else
-                            FunctionTemplate &= Me.FunctionParameters(0).Value
+                            FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                         End If
                     End If
                 End If

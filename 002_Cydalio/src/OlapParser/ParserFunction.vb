@@ -143,7 +143,7 @@ Partial Public Class ParserFunction
             Dim bNotFilter As Boolean
             str = ""
             'a Filter whose first parameter is negated is shown without the member name
-            bNotFilter = (Me.FunctionExpression = "Filter" AndAlso Not Me.FunctionParameters Is Nothing AndAlso Me.FunctionParameters.Count > 0 AndAlso Me.FunctionParameters.Item(0).FunctionOperator = Cydalio.Connectors.Olap.CVFunctionOperator.OperatorNot)
+            bNotFilter = (Me.FunctionExpression = "Filter" AndAlso Not Me.FunctionParameters Is Nothing AndAlso Me.FunctionParameters.Count > 0 AndAlso Me.FunctionParameters.Item(0).Operator = Cydalio.Connectors.Olap.CVFunctionOperator.OperatorNot)
             ' A negated Filter caption leaves out MyName, giving FunctionExpression(parameters).
             If bNotFilter Then
                 ReDim sItem(4)

@@ -190,7 +190,7 @@ Namespace Common.Constants
                                     ' A cache has no name in the query text, so a generated unique
                                     ' name serves as both Name and Caption. The definition is the
                                     ' piece without Trim.
-                                    MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                    MyWithMember.Name = Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
                                     MyWithMember.Expression = MyChars(k)
                                     MyWithMembers.Add(MyWithMember, True)
 
@@ -200,7 +200,7 @@ Namespace Common.Constants
                                     MyWithMember.Type = PivotWithMemberType.CellCalculation
                                     ' Same rule as for caches: a generated name, and the piece
                                     ' without Trim as the definition.
-                                    MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                    MyWithMember.Name = Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
                                     MyWithMember.Expression = MyChars(k)
                                     MyWithMembers.Add(MyWithMember, True)
 
@@ -463,7 +463,7 @@ Namespace Common.Constants
 
                                         MyWithMember = New PivotWithMember
                                         MyWithMember.Type = PivotWithMemberType.Cache
-                                        MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                        MyWithMember.Name = Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
                                         MyWithMember.Expression = MyChars(k)
                                         MyWithMembers.Add(MyWithMember, True)
 
@@ -471,7 +471,7 @@ Namespace Common.Constants
 
                                         MyWithMember = New PivotWithMember
                                         MyWithMember.Type = PivotWithMemberType.CellCalculation
-                                        MyWithMember.Name = GuidHelper.GetGUID(False, True)
+                                        MyWithMember.Name = Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
                                         MyWithMember.Expression = MyChars(k)
                                         MyWithMembers.Add(MyWithMember, True)
 

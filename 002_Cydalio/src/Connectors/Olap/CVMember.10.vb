@@ -432,11 +432,11 @@ Partial Public Class CVMember
 
                     Case MemberOption.Filter
 
-                        If Not objChild.Filter Is Nothing Then
+                        If Not objChild.SearchConditions Is Nothing Then
 
                             ' A child's filter is applied to the whole base expression, not to
                             ' each member's children.
-                            strChildFilter = objChild.Filter.GetExpression(strBaseExpression)
+                            strChildFilter = objChild.SearchConditions.GetExpression(strBaseExpression)
 
                             If Not String.IsNullOrEmpty(strChildFilter) Then
                                 strExpression = strChildFilter
@@ -446,9 +446,9 @@ Partial Public Class CVMember
 
                     Case MemberOption.Conditions
 
-                        If objChild.Conditions IsNot Nothing AndAlso objChild.Conditions.GetType() Is GetType(SearchConditions) Then
+                        If objChild.SearchConditions IsNot Nothing AndAlso objChild.SearchConditions.GetType() Is GetType(SearchConditions) Then
 
-                            objChildConditions = CType(objChild.Conditions, SearchConditions)
+                            objChildConditions = CType(objChild.SearchConditions, SearchConditions)
                             ' As with the filter, the conditions apply to the whole base
                             ' expression.
                             strChildConditions = objChildConditions.GetDescendants(strBaseExpression, False)

@@ -309,7 +309,7 @@ Partial Public Class CVMember
                         strCurrentMember = strCurrentMember & ")"
 
                     Case Cydalio.Olap.Data.MemberOption.Option_FilteredChildren
-                        If Not (objCVMember.Filter Is Nothing) Then
+                        If Not (objCVMember.SearchConditions Is Nothing) Then
 
                             strChildrenFilter = String.Empty
 
@@ -317,7 +317,7 @@ Partial Public Class CVMember
                             ' exactly one child exists, this selection uses Option_InnerFunction,
                             ' and the owner is a Level or Member. In every other case the filter
                             ' is applied directly to the previous set below.
-                            If mvarOwner IsNot Nothing AndAlso Children.Count = 1 AndAlso Me.MemberOption = Cydalio.Olap.Data.MemberOption.Option_InnerFunction Then
+                            If mvarOwner IsNot Nothing AndAlso Children.Count = 1 AndAlso Me.FunctionalOption = Cydalio.Olap.Data.MemberOption.Option_InnerFunction Then
 
                                 objNewLevel = Nothing
 
@@ -327,7 +327,7 @@ Partial Public Class CVMember
                                     ' strChildrenFilter stays empty, so the previous set is
                                     ' filtered instead.
                                     If Not (objNewLevel.ChildLevel Is Nothing) Then
-                                        strChildrenFilter = objCVMember.Filter.GetMdx(strParentDimensionUN & ".CurrentMember.CHILDREN")
+                                        strChildrenFilter = objCVMember.SearchConditions.GetMdx(strParentDimensionUN & ".CurrentMember.CHILDREN")
                                     End If
                                 End If
 
@@ -336,7 +336,7 @@ Partial Public Class CVMember
                                     ' on.
                                     objNewLevel = CType(mvarOwner, Member).Level
                                     If Not (objNewLevel.ChildLevel Is Nothing) Then
-                                        strChildrenFilter = objCVMember.Filter.GetMdx(strParentDimensionUN & ".CurrentMember.CHILDREN")
+                                        strChildrenFilter = objCVMember.SearchConditions.GetMdx(strParentDimensionUN & ".CurrentMember.CHILDREN")
                                     End If
                                 End If
 
@@ -354,7 +354,7 @@ Partial Public Class CVMember
                             Else
                                 ' Fallback path: the child's filter is applied to the whole
                                 ' previous set, not to its children.
-                                strItemFilter = objCVMember.Filter.GetMdx(strPreviousSet)
+                                strItemFilter = objCVMember.SearchConditions.GetMdx(strPreviousSet)
                             End If
 
                             If Not String.IsNullOrEmpty(strItemFilter) Then
@@ -364,8 +364,8 @@ Partial Public Class CVMember
                         End If
 
                     Case Cydalio.Olap.Data.MemberOption.Option_SearchedChildren
-                        If objCVMember.Conditions IsNot Nothing AndAlso objCVMember.Conditions.GetType() Is GetType(SearchConditions) Then
-                            objItemCond = CType(objCVMember.Conditions, SearchConditions)
+                        If objCVMember.SearchConditions IsNot Nothing AndAlso objCVMember.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                            objItemCond = CType(objCVMember.SearchConditions, SearchConditions)
                             ' Search conditions are applied to the previous set itself. Children
                             ' are not expanded first, unlike the Option_SearchedChildren case for
                             ' a member owner.

@@ -214,18 +214,18 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".LastSibling"
                                     End If
                                 Case MemberOption.Filter
-                                    If th.Filter IsNot Nothing Then
+                                    If th.SearchConditions IsNot Nothing Then
                                         ' Here the filter receives the running set itself, not its
                                         ' children as in the parentless case.
-                                        parentFilter = th.Filter.Apply(parentMdx)
+                                        parentFilter = th.SearchConditions.Apply(parentMdx)
                                         If Not String.IsNullOrEmpty(parentFilter) Then
                                             temp_mdx = parentFilter
                                         End If
                                     End If
                                 Case MemberOption.MDXCriteria
                                     ' As above, only an exact SearchConditions instance is used.
-                                    If th.Criteria IsNot Nothing AndAlso th.Criteria.GetType() Is GetType(SearchConditions) Then
-                                        parentCriteria = CType(th.Criteria, SearchConditions)
+                                    If th.SearchConditions IsNot Nothing AndAlso th.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                                        parentCriteria = CType(th.SearchConditions, SearchConditions)
                                         parentCriteriaMdx = parentCriteria.ReplaceText(parentMdx, False)
                                         If Not String.IsNullOrEmpty(parentCriteriaMdx) Then
                                             temp_mdx = parentCriteriaMdx

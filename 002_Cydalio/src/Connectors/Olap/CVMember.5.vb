@@ -88,8 +88,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.CHILDREN|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.CHILDREN|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -100,8 +100,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.PrevMember|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.PrevMember|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -112,8 +112,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.NextMember|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.NextMember|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -126,8 +126,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.FirstChild|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.FirstChild|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -138,8 +138,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.FirstSibling|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.FirstSibling|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -150,8 +150,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.LastChild|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.LastChild|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -162,8 +162,8 @@ Namespace Connectors.Olap
                                     If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
-                                        myFinalValue = myFinalValue.AppendString("{", MyMember.FormattedName, ".CurrentMember,|")
-                                        myFinalValue = myFinalValue.AppendString(MyMember.FormattedName, ".CurrentMember.LastSibling|")
+                                        myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
+                                        myFinalValue = myFinalValue.AppendString(MyMember.UniqueName, ".CurrentMember.LastSibling|")
                                         myFinalValue = myFinalValue.AppendString("}|")
                                         myFinalValue = myFinalValue.AppendString(")")
                                     Else
@@ -185,8 +185,8 @@ Namespace Connectors.Olap
                                 ' empty condition result leaves myFinalValue empty for the next
                                 ' pass.
                                 Case MemberOption.FilterChildren
-                                    If myParent.Conditions IsNot Nothing AndAlso myParent.Conditions.GetType Is GetType(SearchConditions) Then
-                                        myConditions2 = CType(myParent.Conditions, SearchConditions)
+                                    If myParent.SearchConditions IsNot Nothing AndAlso myParent.SearchConditions.GetType Is GetType(SearchConditions) Then
+                                        myConditions2 = CType(myParent.SearchConditions, SearchConditions)
                                         myLocalCondition = myConditions2.GetUniqueName(myStriped, False)
                                         If Not String.IsNullOrEmpty(myLocalCondition) Then
                                             myFinalValue = myLocalCondition

@@ -117,7 +117,7 @@ Namespace Connectors.Olap
             content.AppendLine("<StartUniqueName><![CDATA[" & MyMember.StartMember.UniqueName & "]]></StartUniqueName>")
             ' The start level is read from MyMember.StartLevel, while the end level is read from
             ' EndMember.Level.
-            content.AppendLine("<StartLevel><![CDATA[" & MyMember.StartLevel.UniqueName & "]]></StartLevel>")
+            content.AppendLine("<StartLevel><![CDATA[" & MyMember.Level.UniqueName & "]]></StartLevel>")
 
             content.AppendLine("<EndName><![CDATA[" & MyMember.EndMember.Name & "]]></EndName>")
             content.AppendLine("<EndCaption><![CDATA[" & MyMember.EndMember.Caption & "]]></EndCaption>")

@@ -37,12 +37,12 @@ Partial Public Class PivotData
         If Me.PivotFilters.Count > 0 Then
             For Each Filter As PivotFilter In Me.PivotFilters
                 ''Build where clause where field is in filter and filters is either=or'd or between 
-                If Filter.Enabled AndAlso Filter.Heirarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.Expression) Then
+                If Filter.Enabled AndAlso Filter.Heirarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
                     If WHEREString <> "" Then
                         'Add Or to WHERE clause
                         WHEREString &= " ,|"
                     End If
-                    WHEREString &= Filter.Expression
+                    WHEREString &= Filter.UniqueName
                 End If
             Next
 
@@ -169,11 +169,11 @@ Partial Public Class PivotData
 
         For Each Filter As PivotFilter In Me.PivotFilters
             ''Build where clause where field is in filter and filters is either=or'd or between 
-            If Me.IncludeFilterNames.Contains(Filter.Expression) Then
+            If Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
                 If WhereString <> "" Then
                     WhereString &= " ,|"
                 End If
-                WhereString &= Filter.Expression
+                WhereString &= Filter.UniqueName
             End If
         Next
 
@@ -206,15 +206,15 @@ Partial Public Class PivotData
         End If
 
         'Get distinct heirarchies from both axes
-        If Not Me.PivotAxes(0).Hierarchies Is Nothing AndAlso Me.PivotAxes(0).Hierarchies.Count > 0 Then
+        If Not Me.PivotAxes(0).PivotHierarchies Is Nothing AndAlso Me.PivotAxes(0).PivotHierarchies.Count > 0 Then
             ' Names are added in order: row axis, then column axis, then enabled included filters.
-            For Each RowHierarchy In Me.PivotAxes(0).Hierarchies
+            For Each RowHierarchy In Me.PivotAxes(0).PivotHierarchies
                 Me.DistinctHierarchies.Add(RowHierarchy.Hierarchy.UniqueName)
             Next
         End If
 
-        If Not Me.PivotAxes(1).Hierarchies Is Nothing AndAlso Me.PivotAxes(1).Hierarchies.Count > 0 Then
-            For Each ColHierarchy In Me.PivotAxes(1).Hierarchies
+        If Not Me.PivotAxes(1).PivotHierarchies Is Nothing AndAlso Me.PivotAxes(1).PivotHierarchies.Count > 0 Then
+            For Each ColHierarchy In Me.PivotAxes(1).PivotHierarchies
                 Me.DistinctHierarchies.Add(ColHierarchy.Hierarchy.UniqueName)
             Next
         End If
@@ -225,7 +225,7 @@ Partial Public Class PivotData
 
         For Each Filter As PivotFilter In Me.PivotFilters
             ' Uses the same filter test as GetWhereClause, minus the hierarchy match.
-            If Filter.Enabled AndAlso Me.IncludeFilterNames.Contains(Filter.Expression) Then
+            If Filter.Enabled AndAlso Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
                 Me.DistinctHierarchies.Add(Filter.Heirarchy.UniqueName)
             End If
         Next

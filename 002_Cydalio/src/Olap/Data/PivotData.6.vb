@@ -106,7 +106,7 @@ Partial Public Class PivotData
                         strMDX = strMDX & "WHERE|" & Me.WhereClause
                     End If
                     ' Every segment is closed with "|" before FormatMDX receives the text.
-                    strMDX = FormatMDX(strMDX)
+                    strMDX = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(strMDX)
                 End If
 
             Case PivotAxisIndex.DataAxis
@@ -158,7 +158,7 @@ Partial Public Class PivotData
                     If Me.WhereClause <> "" Then
                         strMDX = strMDX & "WHERE|" & Me.WhereClause
                     End If
-                    strMDX = FormatMDX(strMDX)
+                    strMDX = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(strMDX)
                 End If
 
             Case Else

@@ -70,7 +70,7 @@ Namespace Olap.Data
                             ' WHERE is last, so it takes no trailing separator.
                             MDX &= "WHERE|" & WhereClause
                         End If
-                        MDX = FormatMdx(MDX)
+                        MDX = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MDX)
 
                     Case PivotAxisIndex.Rows
                         ' *******************************
@@ -121,7 +121,7 @@ Namespace Olap.Data
                         If WhereClause <> "" Then
                             MDX &= "WHERE|" & WhereClause
                         End If
-                        MDX = FormatMdx(MDX)
+                        MDX = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MDX)
 
                 End Select
             Catch ex As Exception

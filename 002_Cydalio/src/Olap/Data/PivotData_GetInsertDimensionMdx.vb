@@ -244,7 +244,7 @@ Partial Public Class PivotData
                         End If
                     End If
 
-                    MyMdx = FormatMdx(MyMdx)
+                    MyMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyMdx)
 
                 Case PivotAxisIndex.RowHeader1
 
@@ -419,7 +419,7 @@ Partial Public Class PivotData
                         End If
                     End If
 
-                    MyMdx = FormatMdx(MyMdx)
+                    MyMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyMdx)
 
             End Select
 
