@@ -58,7 +58,7 @@ Partial Public Class Parser
 		End If
 
 		For Each MyHierarchy As ParserHierarchy In mvarParserHierarchies
-			MyBooleanGlobal1 = (MyHierarchy._Member IsNot Nothing) AndAlso (MyHierarchy._Member.Count > 0)
+			MyBooleanGlobal1 = (MyHierarchy.ParserMembers IsNot Nothing) AndAlso (MyHierarchy.ParserMembers.Count > 0)
 			If MyBooleanGlobal1 Then
 				MyAlias = String.Empty
 				For Each MyMember In MyHierarchy._Member
@@ -225,8 +225,8 @@ Partial Public Class Parser
 		End If
 
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
-			If (MyDimension IsNot Nothing) AndAlso (MyDimension._Member IsNot Nothing) AndAlso (MyDimension._Member.Count > 0) Then
-				For Each MyMember As ParserMember In MyDimension._Member
+			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
+				For Each MyMember As ParserMember In MyDimension.ParserMembers
 					MyBooleanLoop = Not String.Equals(MyMember.Expression(), String.Empty)
 
 					If MyBooleanLoop Then
@@ -247,8 +247,8 @@ Partial Public Class Parser
 		End If
 
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
-			If (MyDimension IsNot Nothing) AndAlso (MyDimension._Member IsNot Nothing) AndAlso (MyDimension._Member.Count > 0) Then
-				For Each MyMember As ParserMember In MyDimension._Member
+			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
+				For Each MyMember As ParserMember In MyDimension.ParserMembers
 					MyBoolean = Not String.Equals(MyMember.With(), String.Empty)
 
 					If MyBoolean Then
@@ -259,8 +259,8 @@ Partial Public Class Parser
 		Next
 
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
-			If (MyDimension IsNot Nothing) AndAlso (MyDimension._Member IsNot Nothing) AndAlso (MyDimension._Member.Count > 0) Then
-				For Each MyMember As ParserMember In MyDimension._Member
+			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
+				For Each MyMember As ParserMember In MyDimension.ParserMembers
 					MyBoolean = Not String.Equals(MyMember.SubExpression(), String.Empty)
 
 					If MyBoolean Then

@@ -37,7 +37,7 @@ Namespace OlapParser
                 strMember = ""
                 strFormula = ""
                 If udtHier.Hierarchy.IsAggregatable Then
-                    strMember = udtHier.AllMemberName
+                    strMember = udtHier.Hierarchy.AllMember
                     ' An aggregatable hierarchy without an overall member name adds no total and
                     ' is left out of the combined set.
                     If Not String.IsNullOrEmpty(strMember) Then

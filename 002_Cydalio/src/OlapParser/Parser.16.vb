@@ -59,7 +59,7 @@ Namespace OlapParser
 
                 If IsNothing(PH.Hierarchy) Then
 
-                    H = PH.SetExpression
+                    H = PH.GetHeirarchyCommandWithFunction
 
                     If Not String.IsNullOrEmpty(H) Then
                         ' Blank set expressions are skipped, so the axis may have fewer sets than

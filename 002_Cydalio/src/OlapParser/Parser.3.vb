@@ -177,7 +177,7 @@ Partial Public Class Parser
             'Single Member CalculatedMember, CalculatedSet, NamedSet
             If MySwitch Then MyMember.WithExpression = MyFunction
 
-            MyNonFlattenedHierarchy.Items.Add(MyMember)
+            MyNonFlattenedHierarchy.ParserFunctions.Add(MyMember)
         Next
 
         If mvarParserHierarchies Is Nothing Then Exit Sub
@@ -221,12 +221,12 @@ Partial Public Class Parser
         ' Old items are cloned and appended after the new ones. Hierarchies missing from the
         ' rebuilt set lose their old items.
         For Each MyParserHierarchy As ParserHierarchy In MyTempParserHierarchies
-            If MyParserHierarchy.Items.Count > 0 Then
+            If MyParserHierarchy.ParserFunctions.Count > 0 Then
                 If Not Me.ParserHierarchies(MyParserHierarchy.UniqueName) Is Nothing Then
 
 
-                    For Each MyParserHierarchyItem In MyParserHierarchy.Items
-                        Me.ParserHierarchies(MyParserHierarchy.UniqueName).Items.Add(CType(MyParserHierarchyItem.Clone(), ParserFunction))
+                    For Each MyParserHierarchyItem In MyParserHierarchy.ParserFunctions
+                        Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(CType(MyParserHierarchyItem.Clone(), ParserFunction))
                     Next
                 End If
             End If

@@ -56,13 +56,13 @@ Namespace OlapParser
                 Select Case mvarParserHierarchies.Count
 
                     Case 1
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            mvarSelectMdx &= mvarParserHierarchies(0).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            mvarSelectMdx &= mvarParserHierarchies(0).GetHeirarchyCommandWithFunction
                         Else
                             ' A hierarchy with no selected members falls back to a braced set of
                             ' its default member, so every position still adds a set to the join.
                             mvarSelectMdx &= "{|"
-                            mvarSelectMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            mvarSelectMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             mvarSelectMdx &= "}|"
                         End If
 
@@ -74,15 +74,15 @@ Namespace OlapParser
                         ' In Generate syntax the first hierarchy uses GenerateExpression rather
                         ' than SetExpression. The second one's cross set is built against the
                         ' first hierarchy's name.
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            mvarSelectMdx &= mvarParserHierarchies(0).GenerateExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            mvarSelectMdx &= mvarParserHierarchies(0).GetGenerateCommandWithoutSet
                         Else
                             mvarSelectMdx &= "{|"
-                            mvarSelectMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            mvarSelectMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             mvarSelectMdx &= "}|"
                         End If
                         mvarSelectMdx &= ",|"
-                        mvarSelectMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).Name)
+                        mvarSelectMdx &= mvarParserHierarchies(1).GetGenerateCommandWithoutSet(mvarParserHierarchies(0).Name)
                         mvarSelectMdx &= ")|"
 
                     Case Is > 2
@@ -91,15 +91,15 @@ Namespace OlapParser
                         generateMdx &= "(|"
                         Dim tmpLeft As ParserHierarchy = Nothing
                         Dim tmpRight As ParserHierarchy = Nothing
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            generateMdx &= mvarParserHierarchies(0).GenerateExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            generateMdx &= mvarParserHierarchies(0).GetGenerateCommandWithoutSet
                         Else
                             generateMdx &= "{|"
-                            generateMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            generateMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             generateMdx &= "}|"
                         End If
                         generateMdx &= ",|"
-                        generateMdx &= mvarParserHierarchies(1).BuildCrossSet(mvarParserHierarchies(0).Name)
+                        generateMdx &= mvarParserHierarchies(1).GetGenerateCommandWithoutSet(mvarParserHierarchies(0).Name)
                         generateMdx &= ")|"
 
                         remainingCount = mvarParserHierarchies.Count - 3
@@ -124,7 +124,7 @@ Namespace OlapParser
                             For n = 2 To mvarParserHierarchies.Count - 1
                                 withMdx.Add(mvarParserHierarchies(n).Name)
                                 mvarSelectMdx &= ",|"
-                                mvarSelectMdx &= mvarParserHierarchies(n).BuildCrossSets(withMdx)
+                                mvarSelectMdx &= mvarParserHierarchies(n).GetGenerateCommandWithoutSet(withMdx)
                                 mvarSelectMdx &= ")|"
                             Next
                         End If
@@ -136,30 +136,30 @@ Namespace OlapParser
                 Select Case mvarParserHierarchies.Count
 
                     Case 1
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            mvarSelectMdx &= mvarParserHierarchies(0).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            mvarSelectMdx &= mvarParserHierarchies(0).GetHeirarchyCommandWithFunction
                         Else
                             mvarSelectMdx &= "{|"
-                            mvarSelectMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            mvarSelectMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             mvarSelectMdx &= "}|"
                         End If
 
                     Case 2
                         mvarSelectMdx &= "CrossJoin|"
                         mvarSelectMdx &= "(|"
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            mvarSelectMdx &= mvarParserHierarchies(0).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            mvarSelectMdx &= mvarParserHierarchies(0).GetHeirarchyCommandWithFunction
                         Else
                             mvarSelectMdx &= "{|"
-                            mvarSelectMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            mvarSelectMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             mvarSelectMdx &= "}|"
                         End If
                         mvarSelectMdx &= ",|"
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).SelectedMembers.Count > 0 Then
-                            mvarSelectMdx &= mvarParserHierarchies(1).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserMembers.Count > 0 Then
+                            mvarSelectMdx &= mvarParserHierarchies(1).GetHeirarchyCommandWithFunction
                         Else
                             mvarSelectMdx &= "{|"
-                            mvarSelectMdx &= mvarParserHierarchies(1).DefaultMemberExpression
+                            mvarSelectMdx &= mvarParserHierarchies(1).Hierarchy.DefaultMember
                             mvarSelectMdx &= "}|"
                         End If
                         mvarSelectMdx &= ")|"
@@ -168,19 +168,19 @@ Namespace OlapParser
                         crossJoinMdx = ""
                         crossJoinMdx &= "CrossJoin|"
                         crossJoinMdx &= "(|"
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).SelectedMembers.Count > 0 Then
-                            crossJoinMdx &= mvarParserHierarchies(0).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserMembers.Count > 0 Then
+                            crossJoinMdx &= mvarParserHierarchies(0).GetHeirarchyCommandWithFunction
                         Else
                             crossJoinMdx &= "{|"
-                            crossJoinMdx &= mvarParserHierarchies(0).DefaultMemberExpression
+                            crossJoinMdx &= mvarParserHierarchies(0).Hierarchy.DefaultMember
                             crossJoinMdx &= "}|"
                         End If
                         crossJoinMdx &= ",|"
-                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).SelectedMembers.Count > 0 Then
-                            crossJoinMdx &= mvarParserHierarchies(1).SetExpression
+                        If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies.Count > 1 AndAlso mvarParserHierarchies(1).ParserMembers.Count > 0 Then
+                            crossJoinMdx &= mvarParserHierarchies(1).GetHeirarchyCommandWithFunction
                         Else
                             crossJoinMdx &= "{|"
-                            crossJoinMdx &= mvarParserHierarchies(1).DefaultMemberExpression
+                            crossJoinMdx &= mvarParserHierarchies(1).Hierarchy.DefaultMember
                             crossJoinMdx &= "}|"
                         End If
                         crossJoinMdx &= ")|"
@@ -199,11 +199,11 @@ Namespace OlapParser
 
                             For n = 2 To mvarParserHierarchies.Count - 1
                                 mvarSelectMdx &= ",|"
-                                If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(n).SelectedMembers.Count > 0 Then
-                                    mvarSelectMdx &= mvarParserHierarchies(n).SetExpression
+                                If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(n).ParserMembers.Count > 0 Then
+                                    mvarSelectMdx &= mvarParserHierarchies(n).GetHeirarchyCommandWithFunction
                                 Else
                                     mvarSelectMdx &= "{|"
-                                    mvarSelectMdx &= mvarParserHierarchies(n).DefaultMemberExpression
+                                    mvarSelectMdx &= mvarParserHierarchies(n).Hierarchy.DefaultMember
                                     mvarSelectMdx &= "}|"
                                 End If
                                 mvarSelectMdx &= ")|"

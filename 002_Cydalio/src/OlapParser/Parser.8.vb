@@ -63,10 +63,10 @@ Partial Public Class Parser
                 ' A hierarchy with its own functions contributes its function set in place of the
                 ' plain "{member set}".
                 If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserFunctions.Count > 0 Then
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).FunctionSetMdx
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).GetHeirarchyCommandWithFunction
                 Else
                     mvarSelectMdx = mvarSelectMdx & "{|"
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).MemberSetName
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).TotalSetUniqueName
                     mvarSelectMdx = mvarSelectMdx & "}|"
                 End If
 
@@ -78,17 +78,17 @@ Partial Public Class Parser
                 ' In the Generate form the first hierarchy uses GenerateSetMdx rather than
                 ' FunctionSetMdx.
                 If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserFunctions.Count > 0 Then
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).GenerateSetMdx
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).GetGenerateCommandWithoutSet
                 Else
                     mvarSelectMdx = mvarSelectMdx & "{|"
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).MemberSetName
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(0).TotalSetUniqueName
                     mvarSelectMdx = mvarSelectMdx & "}|"
                 End If
 
                 mvarSelectMdx = mvarSelectMdx & ",|"
                 ' The second hierarchy receives the first hierarchy's unique name so its set can
                 ' refer to the current outer member.
-                mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).UniqueName)
+                mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(1).GetGenerateCommandWithoutSet(mvarParserHierarchies(0).UniqueName)
                 mvarSelectMdx = mvarSelectMdx & ")|"
 
             ElseIf vHierarchyCount > 2 Then
@@ -99,15 +99,15 @@ Partial Public Class Parser
                 vHoldingMdx = vHoldingMdx & "(|"
 
                 If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(0).ParserFunctions.Count > 0 Then
-                    vHoldingMdx = vHoldingMdx & mvarParserHierarchies(0).GenerateSetMdx
+                    vHoldingMdx = vHoldingMdx & mvarParserHierarchies(0).GetGenerateCommandWithoutSet
                 Else
                     vHoldingMdx = vHoldingMdx & "{|"
-                    vHoldingMdx = vHoldingMdx & mvarParserHierarchies(0).MemberSetName
+                    vHoldingMdx = vHoldingMdx & mvarParserHierarchies(0).TotalSetUniqueName
                     vHoldingMdx = vHoldingMdx & "}|"
                 End If
 
                 vHoldingMdx = vHoldingMdx & ",|"
-                vHoldingMdx = vHoldingMdx & mvarParserHierarchies(1).GetCrossProductMdx(mvarParserHierarchies(0).UniqueName)
+                vHoldingMdx = vHoldingMdx & mvarParserHierarchies(1).GetGenerateCommandWithoutSet(mvarParserHierarchies(0).UniqueName)
                 vHoldingMdx = vHoldingMdx & ")|"
 
                 vHighestDimIndex = mvarParserHierarchies.Count - 3
@@ -134,7 +134,7 @@ Partial Public Class Parser
                         ' name plus every name before it.
                         vHierarchyNames.Add(mvarParserHierarchies(vDimIndex).UniqueName)
                         mvarSelectMdx = mvarSelectMdx & ",|"
-                        mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vDimIndex).GetCrossProductMdx(vHierarchyNames)
+                        mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vDimIndex).GetGenerateCommandWithoutSet(vHierarchyNames)
                         mvarSelectMdx = mvarSelectMdx & ")|"
                     Next vDimIndex
 
@@ -152,11 +152,11 @@ Partial Public Class Parser
                 End If
 
                 If mvarParserHierarchies.Any() AndAlso mvarParserHierarchies(vHierarchyIndex).ParserFunctions.Count > 0 Then
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vHierarchyIndex).FunctionSetMdx
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vHierarchyIndex).GetHeirarchyCommandWithFunction
                     mvarSelectMdx = mvarSelectMdx & "|"
                 Else
                     mvarSelectMdx = mvarSelectMdx & "{|"
-                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vHierarchyIndex).MemberSetName
+                    mvarSelectMdx = mvarSelectMdx & mvarParserHierarchies(vHierarchyIndex).TotalSetUniqueName
                     mvarSelectMdx = mvarSelectMdx & "}|"
                 End If
 

@@ -48,13 +48,13 @@ Partial Public Class Parser
       ' otherwise its members go in a plain set in braces.
       If mvarParserHierarchies.IsFunctionDefined AndAlso mvarParserHierarchies(IntCounter2).ParserFunctions.Count > 0 Then
 
-        mvarSelectMdx &= mvarParserHierarchies(IntCounter2).ToStringWithFunctions()
+        mvarSelectMdx &= mvarParserHierarchies(IntCounter2).GetHeirarchyCommandWithFunction()
         mvarSelectMdx &= "|"
 
       Else
 
         mvarSelectMdx &= "{|"
-        mvarSelectMdx &= mvarParserHierarchies(IntCounter2).ToStringForSelect()
+        mvarSelectMdx &= mvarParserHierarchies(IntCounter2).GetHeirarchyCommand()
         mvarSelectMdx &= "}|"
 
       End If
@@ -132,7 +132,7 @@ Partial Public Class Parser
           If Not (Me.ParserHierarchies(MyParserHierarchy.UniqueName))  is nothing then
 
             Me.ParserHierarchies(MyParserHierarchy.UniqueName).DisplayMode = MyParserHierarchy.DisplayMode
-            Me.ParserHierarchies(MyParserHierarchy.UniqueName).DisplayLevel = MyParserHierarchy.DisplayLevel
+            Me.ParserHierarchies(MyParserHierarchy.UniqueName).DisplayMode = MyParserHierarchy.DisplayMode
 
             If MyParserHierarchy.ParserMemberProperties.Count > 0 then
 

@@ -23,9 +23,9 @@ Partial Public Class Parser
             ' Only hierarchies that are not themselves property hierarchies contribute names.
             setExit = (Not setHierarchy.Hierarchy.IsProperty)
             If setExit Then
-                setHasProperties = (setHierarchy.Levels.Count > 0)
+                setHasProperties = (setHierarchy.ParserMemberProperties.Count > 0)
                 If setHasProperties Then
-                    For Each setProperty As ParserMemberProperty In setHierarchy.Levels
+                    For Each setProperty As ParserMemberProperty In setHierarchy.ParserMemberProperties
                         For Each setLevel In setHierarchy.Hierarchy.Levels
                             ' The Count check comes first so that the indexer is never used on an
                             ' empty collection, since AndAlso short-circuits.
