@@ -26,12 +26,12 @@ Partial Public MustInherit Class PivotTable
             mvarSnapshotView = value
             ' The redraw applies only in pivot usage; BeginUpdate/EndUpdate batch it into one
             ' repaint.
-            If Me.QueryUsage = QueryUsageMode.Pivot Then
+            If Me.QueryUsageMode = QueryUsageMode.Pivot Then
                 BeginUpdate()
                 ' This reads the field, not the property, so a view change never creates a setter.
                 ' Icons are redrawn only when a setter already exists and shows icons.
                 If mvarSnapShotSetter IsNot Nothing AndAlso Me.mvarSnapShotSetter.Type = SnapShotSetterType.Icons Then
-                    DisplaySnapShotSetter()
+                    DisplaySnapshotImage()
                 End If
                 EndUpdate()
             End If

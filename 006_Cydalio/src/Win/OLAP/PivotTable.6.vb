@@ -95,27 +95,31 @@ Namespace Win.OLAP
                 ' calculated row/column is prepared before any is applied, so no apply runs while
                 ' another one is still unprepared.
                 If CalculatedRowCols.Count > 0 Then
-                    If CalculatedRowCols.DependsOnShowMode(value) Then
-                        PrepareShowMode(value)
-                        ' Count is checked again after PrepareShowMode. If the collection is empty
+                    If CalculatedRowCols.CheckingExistingItem(value) Then
+                        OnRemoveAs(value)
+                        ' Count is checked again after OnRemoveAs. If the collection is empty
                         ' by then, nothing is applied.
                         If CalculatedRowCols.Count > 0 Then
                             Dim mRowCols As CalculatedRowCols = CType(CalculatedRowCols.Clone(), CalculatedRowCols)
                             For Each mRowCol As CalculatedRowCol In mRowCols
-                                PrepareShowMode(mRowCol.ShowMode)
+                                OnRemoveAs(mRowCol.PivotShowMode)
                             Next
                             For Each mRowCol As CalculatedRowCol In mRowCols
-                                ApplyShowMode(mRowCol.ShowMode)
+                                OnShowAs(mRowCol.PivotShowMode)
                             Next
                         End If
                     Else
-                        ApplyShowMode(value)
+                        OnShowAs(value)
                     End If
                 Else
-                    ApplyShowMode(value)
+                    OnShowAs(value)
                 End If
             End Set
         End Property
+
+        Public Sub ShowData(ByVal MyMode As PivotShowMode)
+            Me.ShowMode = MyMode
+        End Sub
 
         Public Property IsBusy As Boolean
             Get
