@@ -13,8 +13,8 @@ Partial Public Class CPTabControl
 #Region "Overridden methods"
     Protected Overrides Sub HandleShowingTabPage(ByVal MyPage As Cydalio.Win.Controls.CPTabPage, ByVal MyControl As System.Windows.Forms.Control)
 
-        ' Runs once per page, because WasShown is set below even when the control is not a form.
-        If Not MyPage.WasShown Then
+        ' Runs once per page, because Shown is set below even when the control is not a form.
+        If Not MyPage.Shown Then
             ' Exact type match: an instance of a class derived from Form does not pass this test.
             If MyControl.GetType Is GetType(System.Windows.Forms.Form) Then
                 Dim MyForm As Form = CType(MyControl, Form)
@@ -23,7 +23,7 @@ Partial Public Class CPTabControl
                     CPControlBase.HideAllParent(MyControl)
                 End If
             End If
-            MyPage.WasShown = True
+            MyPage.Shown = True
         End If
 
         CPControlBase.ShowChildControls(MyControl)
@@ -54,7 +54,7 @@ Partial Public Class CPTabControl
                 ' -1 means no page is selected, so the list is only indexed when a selection
                 ' exists.
                 If mvarSelectedPageIndex <> -1 AndAlso MyPage Is mvarTabPages.Item(mvarSelectedPageIndex) Then
-                    DoSelectPage(MyPage)
+                    SelectPage(MyPage)
                 End If
                 Recalculate()
                 Invalidate()
@@ -64,7 +64,7 @@ Partial Public Class CPTabControl
             Case 14
                 ' Only a page becoming visible reacts here; hiding a tab changes nothing in this
                 ' handler.
-                If MyPage.TabVisible Then
+                If MyPage.PageIsVisible Then
                     SelectPage(MyPage)
                     ChangePageVisible(MyPage)
                 End If
@@ -91,11 +91,11 @@ Partial Public Class CPTabControl
 
         If mvarTabPages.Count > 0 Then
             Dim MyPage As CPTabPage
-            If IsDesignMode Then
+            If DesignMode Then
                 ' In the designer any mouse button selects, and with no early exit every page
                 ' whose tab contains the point is selected, the last one winning.
                 For Each MyPage In mvarTabPages
-                    Dim MyRect As Rectangle = MyPage.TabBounds
+                    Dim MyRect As Rectangle = MyPage.TabRect
                     flag = MyRect.Contains(e.X, e.Y)
                     If flag Then
                         Dim selectionService As ISelectionService = CType(GetService(GetType(ISelectionService)), ISelectionService)
@@ -108,7 +108,7 @@ Partial Public Class CPTabControl
             Else
                 ' At run time only the left button selects, and the first matching tab wins.
                 For Each MyPage In mvarTabPages
-                    Dim MyRect As Rectangle = MyPage.TabBounds
+                    Dim MyRect As Rectangle = MyPage.TabRect
                     flag = MyRect.Contains(e.X, e.Y)
                     If flag Then
                         If e.Button = MouseButtons.Left Then
@@ -150,25 +150,25 @@ Partial Public Class CPTabControl
 #Region "Calculation routines"
     Private Function GetRequiredTabSpace(ByVal g As Graphics, ByVal MyPage As CPTabPage) As Integer
         Dim totalwidth As Integer
-        totalwidth = GetSp(PositionIndex.BorderLeft)
+        totalwidth = GetPositioninInt(PositionIndex.BorderLeft)
         Dim MyFont As Font
         Dim MySize As SizeF
         Dim DoIt As Boolean
 
-        totalwidth += GetSp(PositionIndex.BorderRight)
+        totalwidth += GetPositioninInt(PositionIndex.BorderRight)
         DoIt = MyPage.HasImage
         If DoIt Then
-            totalwidth += GetSp(PositionIndex.ImageGapLeft)
+            totalwidth += GetPositioninInt(PositionIndex.ImageGapLeft)
             totalwidth += mvarImageWidth
-            totalwidth += GetSp(PositionIndex.ImageGapRight)
+            totalwidth += GetPositioninInt(PositionIndex.ImageGapRight)
         End If
-        DoIt = MyPage.TabText.Length > 0
+        DoIt = MyPage.Text.Length > 0
         If DoIt Then
             MyFont = MyBase.Font
-            MySize = g.MeasureString(MyPage.TabText, MyFont)
+            MySize = g.MeasureString(MyPage.Text, MyFont)
             ' The +1 covers the fraction lost when the measured width is converted to an integer,
             ' e.g. gap 3 and width 40.4 add 3 + 40 + 1 = 44.
-            totalwidth += GetSp(PositionIndex.TextGapLeft) + CInt(MySize.Width) + 1
+            totalwidth += GetPositioninInt(PositionIndex.TextGapLeft) + CInt(MySize.Width) + 1
         End If
         Return totalwidth
     End Function

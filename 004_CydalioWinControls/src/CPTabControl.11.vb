@@ -37,10 +37,10 @@ Partial Public Class CPTabControl
 
                 If myTab < Me.mvarStartPageIndex Then
                     ' a page out of our range is cancelled
-                    Me.mvarTabPages.Item(myTab).Bounds = mvarNullPosition
+                    Me.mvarTabPages.Item(myTab).TabRect = mvarNullPosition
                 Else
                     ' a page in our range starts with the bare minimum
-                    Me.mvarTabPages.Item(myTab).Bounds = MyMinTabRect
+                    Me.mvarTabPages.Item(myTab).TabRect = MyMinTabRect
                 End If
 
             Next myTab
@@ -64,10 +64,10 @@ Partial Public Class CPTabControl
 
                     For Each ctp In Me.mvarTabPages
 
-                        rectTab = ctp.Bounds
+                        rectTab = ctp.TabRect
 
                         ' how much wider is our "needed width"?
-                        myPrevWidth = Me.GetStringWidth(g, ctp) - rectTab.Width
+                        myPrevWidth = Me.GetRequiredTabSpace(g, ctp) - rectTab.Width
 
                         ' A caption narrower than the current width gives a negative value here.
                         ' That shrinks the tab to its caption width and adds the difference back
@@ -77,7 +77,7 @@ Partial Public Class CPTabControl
                         End If
 
                         rectTab.Width = rectTab.Width + myPrevWidth
-                        ctp.Bounds = rectTab
+                        ctp.TabRect = rectTab
 
                         ' myWidth is fixed before this loop, so this running total does not change
                         ' the cap for later pages.
@@ -98,11 +98,11 @@ Partial Public Class CPTabControl
                 ' Only X is set here, so Y and Height stay as MyMinTabRect or mvarNullPosition
                 ' gave them. For example, MyStart 10 with widths 40 and 55 gives X values of 10
                 ' and 51.
-                rectTabs = ctp.Bounds
+                rectTabs = ctp.TabRect
                 rectTabs.X = MyStart
 
                 ' always record the updated page properties
-                ctp.Bounds = rectTabs
+                ctp.TabRect = rectTabs
 
                 ' next position is one (1) pixel gap
                 MyStart += rectTabs.Width + 1
@@ -138,10 +138,10 @@ Partial Public Class CPTabControl
 
                 If myTab < Me.mvarStartPageIndex Then
                     ' a page out of our range is cancelled
-                    Me.mvarTabPages.Item(myTab).Bounds = mvarNullPosition
+                    Me.mvarTabPages.Item(myTab).TabRect = mvarNullPosition
                 Else
                     ' a page in our range starts with the bare minimum
-                    Me.mvarTabPages.Item(myTab).Bounds = MyMinTabRect
+                    Me.mvarTabPages.Item(myTab).TabRect = MyMinTabRect
                 End If
 
             Next myTab
@@ -162,17 +162,17 @@ Partial Public Class CPTabControl
 
                     For Each ctp In Me.mvarTabPages
 
-                        rectTab = ctp.Bounds
+                        rectTab = ctp.TabRect
 
                         ' how much wider is our "needed width"?
-                        myPrevWidth = Me.GetStringWidth(g, ctp) - rectTab.Width
+                        myPrevWidth = Me.GetRequiredTabSpace(g, ctp) - rectTab.Width
 
                         If myPrevWidth > myWidth Then
                             myPrevWidth = myWidth
                         End If
 
                         rectTab.Width = rectTab.Width + myPrevWidth
-                        ctp.Bounds = rectTab
+                        ctp.TabRect = rectTab
 
                         MyMaxWidth = MyMaxWidth - myPrevWidth
 
@@ -188,11 +188,11 @@ Partial Public Class CPTabControl
             '************************************************************
             For Each ctp In Me.mvarTabPages
 
-                rectTabs = ctp.Bounds
+                rectTabs = ctp.TabRect
                 rectTabs.X = MyStart
 
                 ' always record the updated page properties
-                ctp.Bounds = rectTabs
+                ctp.TabRect = rectTabs
 
                 ' next position is one (1) pixel gap
                 MyStart += rectTabs.Width + 1
@@ -213,17 +213,17 @@ Partial Public Class CPTabControl
         Dim iRet As Integer
 
         ' add in the Image GapTop, image height and Image GapBottom
-        iNext = Me.GetPositionValue(PositionIndex.ImageGapTop)
+        iNext = Me.GetPositioninInt(PositionIndex.ImageGapTop)
         iNext += mvarImageGapTopExtra
         iNext += mvarImageHeight
         iNext += mvarImageGapBottomExtra
-        iNext += Me.GetPositionValue(PositionIndex.ImageGapBottom)
-        iNext += Me.GetPositionValue(PositionIndex.BorderBottom)
+        iNext += Me.GetPositioninInt(PositionIndex.ImageGapBottom)
+        iNext += Me.GetPositioninInt(PositionIndex.BorderBottom)
 
         ' Top Border
-        iRet = Me.GetPositionValue(PositionIndex.BorderTop)
+        iRet = Me.GetPositioninInt(PositionIndex.BorderTop)
         iRet += iNext
-        iRet += Me.GetPositionValue(PositionIndex.PagesGapBottom)
+        iRet += Me.GetPositioninInt(PositionIndex.PagesGapBottom)
 
         ' we return the gross height
         Return iRet
@@ -332,7 +332,7 @@ Partial Public Class CPTabControl
         maxBottom = Me.mvarPanelTabsRect.Y - Me.mvarPanelThumbRect.Height
         ' Item(0) needs at least one page, and StartResizeOperation only begins a drag when there
         ' is one. The height of the first page stands for every page.
-        tabsHeight = Me.mvarTabPages.Count * Me.mvarTabPages.Item(0).Bounds.Height
+        tabsHeight = Me.mvarTabPages.Count * Me.mvarTabPages.Item(0).TabRect.Height
         minTop = maxBottom + tabsHeight
 
         ' The top limit never goes above the bottom of the head panel.

@@ -20,6 +20,14 @@ Partial Public Class CPTabControl
         OnMouseLeave = 8
         OnMouseMove = 9
         OnMouseUp = 10
+        Selected = 11
+        Resize = 12
+        Paint = 13
+        Layout = 14
+        LoadSetting = 15
+        SaveSetting = 16
+        Unsated = 17
+        ModifyTabPos = 18
     End Enum
 
     ''' <summary>

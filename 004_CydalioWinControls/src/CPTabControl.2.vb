@@ -47,57 +47,57 @@ Partial Public Class CPTabControl
 				' mvarPanelHeadRect, so the last visible page is drawn on top.
 				For Each page In Me.mvarTabPages
 					If page.Visible Then
-						mvarSuperHeader.CornerRadius = 5
+						mvarSuperHeader.Curvature = 5
 
 						Select Case mvarSuperHeaderType
 							Case SuperHeaderTypeEnum.SHT_Dashboard
 								mvarSuperHeader.BorderColor = Color.FromArgb(59, 135, 255)
-								mvarSuperHeader.BackColor = Color.FromArgb(49, 106, 197)
+								mvarSuperHeader.BackColor1 = Color.FromArgb(49, 106, 197)
 								mvarSuperHeader.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical
 								mvarSuperHeader.Text = page.Text
-								mvarSuperHeader.Bounds = mvarPanelHeadRect
+								mvarSuperHeader.DrawBounds = mvarPanelHeadRect
 								mvarSuperHeader.ForeColor = mvarHeaderForeColor
-								mvarSuperHeader.CornerCurve = CornerCurveMode.All
-								mvarSuperHeader.BorderThickness = 0
-								mvarSuperHeader.HeaderType = SuperHeaderTypeEnum.SHT_Dashboard
+								mvarSuperHeader.CurveMode = CornerCurveMode.All
+								mvarSuperHeader.BorderWidth = 0
+								mvarSuperHeader.SuperHeaderType = SuperHeaderTypeEnum.SHT_Dashboard
 							Case SuperHeaderTypeEnum.SHT_Layout
 								mvarSuperHeader.BorderColor = SystemColors.ControlDark
-								mvarSuperHeader.BackColor = SystemColors.Control
+								mvarSuperHeader.BackColor1 = SystemColors.Control
 								mvarSuperHeader.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical
 								mvarSuperHeader.Text = page.Text
-								mvarSuperHeader.Bounds = mvarPanelHeadRect
+								mvarSuperHeader.DrawBounds = mvarPanelHeadRect
 								mvarSuperHeader.ForeColor = SystemColors.ControlText
-								mvarSuperHeader.CornerCurve = CornerCurveMode.All
-								mvarSuperHeader.BorderThickness = 0
-								mvarSuperHeader.HeaderType = SuperHeaderTypeEnum.SHT_Layout
+								mvarSuperHeader.CurveMode = CornerCurveMode.All
+								mvarSuperHeader.BorderWidth = 0
+								mvarSuperHeader.SuperHeaderType = SuperHeaderTypeEnum.SHT_Layout
 							Case SuperHeaderTypeEnum.SHT_Layout_Active
 								mvarSuperHeader.BorderColor = SystemColors.ControlText
-								mvarSuperHeader.BackColor = SystemColors.ActiveCaption
+								mvarSuperHeader.BackColor1 = SystemColors.ActiveCaption
 								mvarSuperHeader.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical
 								mvarSuperHeader.Text = page.Text
-								mvarSuperHeader.Bounds = mvarPanelHeadRect
+								mvarSuperHeader.DrawBounds = mvarPanelHeadRect
 								mvarSuperHeader.ForeColor = SystemColors.ActiveCaptionText
-								mvarSuperHeader.CornerCurve = CornerCurveMode.All
-								mvarSuperHeader.BorderThickness = 0
-								mvarSuperHeader.HeaderType = SuperHeaderTypeEnum.SHT_Layout_Active
+								mvarSuperHeader.CurveMode = CornerCurveMode.All
+								mvarSuperHeader.BorderWidth = 0
+								mvarSuperHeader.SuperHeaderType = SuperHeaderTypeEnum.SHT_Layout_Active
 							' Unknown header types use the Dashboard look.
 							Case Else
 								mvarSuperHeader.BorderColor = Color.FromArgb(59, 135, 255)
-								mvarSuperHeader.BackColor = Color.FromArgb(49, 106, 197)
+								mvarSuperHeader.BackColor1 = Color.FromArgb(49, 106, 197)
 								mvarSuperHeader.GradientMode = System.Drawing.Drawing2D.LinearGradientMode.Vertical
 								mvarSuperHeader.Text = page.Text
-								mvarSuperHeader.Bounds = mvarPanelHeadRect
+								mvarSuperHeader.DrawBounds = mvarPanelHeadRect
 								mvarSuperHeader.ForeColor = mvarHeaderForeColor
-								mvarSuperHeader.CornerCurve = CornerCurveMode.All
-								mvarSuperHeader.BorderThickness = 0
-								mvarSuperHeader.HeaderType = SuperHeaderTypeEnum.SHT_Dashboard
+								mvarSuperHeader.CurveMode = CornerCurveMode.All
+								mvarSuperHeader.BorderWidth = 0
+								mvarSuperHeader.SuperHeaderType = SuperHeaderTypeEnum.SHT_Dashboard
 						End Select
 
-						mvarSuperHeader.Draw(e)
+						mvarSuperHeader.DrawHeader(e)
 					End If
 				Next
-			Case ControlEvents.MouseEnter
-			Case ControlEvents.MouseLeave
+			Case ControlEvents.OnMouseEnter
+			Case ControlEvents.OnMouseLeave
 			Case ControlEvents.Selected
 			Case ControlEvents.Resize
 			Case ControlEvents.Paint
@@ -163,13 +163,13 @@ Partial Public Class CPTabControl
 
 		format.HotkeyPrefix = Drawing.Text.HotkeyPrefix.Show
 
-		top = (rectTab.Top + Me.GetPosition(PositionIndex.ImageGapTop))
+		top = (rectTab.Top + Me.GetPositioninInt(PositionIndex.ImageGapTop))
 
-		bottom = rectTab.Bottom - 6 - Me.GetPosition(PositionIndex.BorderBottom)
+		bottom = rectTab.Bottom - 6 - Me.GetPositioninInt(PositionIndex.BorderBottom)
 
-		top += Me.GetPosition(PositionIndex.TextOffset)
+		top += Me.GetPositioninInt(PositionIndex.TextOffset)
 
-		xDraw += Me.GetPosition(PositionIndex.TextGapLeft)
+		xDraw += Me.GetPositioninInt(PositionIndex.TextGapLeft)
 
 		'DrawText
 		draw = (xDraw < xMax)
@@ -218,12 +218,12 @@ Partial Public Class CPTabControl
 					tabBitmap.MakeTransparent()
 
 					' The left gap must fit before any of the icon is drawn.
-					iv = (xDraw + Me.GetPosition(PositionIndex.ImageGapLeft)) <= xMax
+					iv = (xDraw + Me.GetPositioninInt(PositionIndex.ImageGapLeft)) <= xMax
 
 					If iv Then
 
-						xDraw += Me.GetPosition(PositionIndex.ImageGapLeft)
-						y = rectTab.Top + Me.GetPosition(PositionIndex.ImageGapTop) + mvarImageGapTopExtra
+						xDraw += Me.GetPositioninInt(PositionIndex.ImageGapLeft)
+						y = rectTab.Top + Me.GetPositioninInt(PositionIndex.ImageGapTop) + mvarImageGapTopExtra
 						draw = (xDraw + mvarImageWidth) <= xMax
 
 						If draw Then
@@ -238,7 +238,7 @@ Partial Public Class CPTabControl
 
 							End If
 
-							xDraw += mvarImageWidth + Me.GetPosition(PositionIndex.ImageGapRight)
+							xDraw += mvarImageWidth + Me.GetPositioninInt(PositionIndex.ImageGapRight)
 
 						Else
 

@@ -49,8 +49,8 @@ Partial Public Class CPTabControl
                 upSecode.Inflate(1, 1)
                 downRectAdj.Inflate(1, 1)
 
-                Dim upBrush As New LinearGradientBrush(upSecode, .Color1, .Color2, LinearGradientMode.Vertical)
-                Dim downBrush As New LinearGradientBrush(downRectAdj, .Color3, .Color4, LinearGradientMode.Vertical)
+                Dim upBrush As New LinearGradientBrush(upSecode, .InsideTop1, .InsideTop2, LinearGradientMode.Vertical)
+                Dim downBrush As New LinearGradientBrush(downRectAdj, .InsideBottom1, .InsideBottom2, LinearGradientMode.Vertical)
                 g.FillRectangle(upBrush, upFirst)
                 g.FillRectangle(downBrush, downRect)
                 upBrush.Dispose()
@@ -67,8 +67,8 @@ Partial Public Class CPTabControl
 
                 ' These brushes are built before the shrink below, so the inner gradient spans the
                 ' outer halves.
-                Dim innerUpBrush As New LinearGradientBrush(upSecode, .Color5, .Color6, LinearGradientMode.Vertical)
-                Dim innerDownBrush As New LinearGradientBrush(downRectAdj, .Color7, .Color8, LinearGradientMode.Vertical)
+                Dim innerUpBrush As New LinearGradientBrush(upSecode, .FillTop1, .FillTop2, LinearGradientMode.Vertical)
+                Dim innerDownBrush As New LinearGradientBrush(downRectAdj, .FillBottom1, .FillBottom2, LinearGradientMode.Vertical)
 
                 ' The outer pass stays visible as a one-pixel frame.
                 MyRect.Inflate(-1, -1)

@@ -12,8 +12,8 @@ Partial Public Class CPTabControl
     ''' </summary>
     Private Sub DrawNavigatorInActivePage(ByVal g As Graphics, ByVal MyRect As Rectangle)
 
-        Select Case Me.NavigatorsBackColorTheme
-            Case SuperHeaderTypeEnum.Blue
+        Select Case Me.ColorSchema
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Blue
                 Dim TopRect, TopBrushRect, BottomRect, BottomBrushRect As Rectangle
                 Dim InnerTopBrush, InnerBottomBrush, OuterTopBrush, OuterBottomBrush As LinearGradientBrush
                 Dim HalfRect As Integer ' toiminta muuttujat
@@ -49,8 +49,8 @@ Partial Public Class CPTabControl
                     ' gradient end colours just outside the filled area.
                     TopBrushRect.Inflate(1, 1)
                     BottomBrushRect.Inflate(1, 1)
-                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.OuterTopBegin, GradientColors.OuterTopEnd, LinearGradientMode.Vertical)
-                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.OuterBottomBegin, GradientColors.OuterBottomEnd, LinearGradientMode.Vertical)
+                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InsideTop1, GradientColors.InsideTop2, LinearGradientMode.Vertical)
+                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InsideBottom1, GradientColors.InsideBottom2, LinearGradientMode.Vertical)
                     ' The outer halves must be painted before the inner ones, because the inner
                     ' fill overwrites all but the outer one-pixel edge.
                     g.FillRectangle(OuterTopBrush, TopRect)
@@ -71,8 +71,8 @@ Partial Public Class CPTabControl
                     ' The inner brushes are built from the outer halves before MyRect shrinks
                     ' again. So the inner gradient spans the same rows as the outer one, and only
                     ' the filled area moves one pixel in.
-                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InnerTopBegin, GradientColors.InnerTopEnd, LinearGradientMode.Vertical)
-                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InnerBottomBegin, GradientColors.InnerBottomEnd, LinearGradientMode.Vertical)
+                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.FillTop1, GradientColors.FillTop2, LinearGradientMode.Vertical)
+                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.FillBottom1, GradientColors.FillBottom2, LinearGradientMode.Vertical)
                     ' Example: MyRect 0,0,20,24 becomes 1,1,18,22 with 11/11 halves. The brush
                     ' rectangles are 0,0,20,13 and 0,11,20,13. The inner fill is 2,2,16,20 with
                     ' 10/10 halves at y 2 and 12.
@@ -90,7 +90,7 @@ Partial Public Class CPTabControl
                 End Using
 
             ' Same steps as the Blue case; only the gradient colours differ.
-            Case SuperHeaderTypeEnum.Silver
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Silver
                 Dim TopRect, TopBrushRect, BottomRect, BottomBrushRect As Rectangle
                 Dim InnerTopBrush, InnerBottomBrush, OuterTopBrush, OuterBottomBrush As LinearGradientBrush
                 Dim HalfRect As Integer ' toiminta muuttujat
@@ -116,8 +116,8 @@ Partial Public Class CPTabControl
                     BottomBrushRect = BottomRect
                     TopBrushRect.Inflate(1, 1)
                     BottomBrushRect.Inflate(1, 1)
-                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.OuterTopBegin, GradientColors.OuterTopEnd, LinearGradientMode.Vertical)
-                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.OuterBottomBegin, GradientColors.OuterBottomEnd, LinearGradientMode.Vertical)
+                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InsideTop1, GradientColors.InsideTop2, LinearGradientMode.Vertical)
+                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InsideBottom1, GradientColors.InsideBottom2, LinearGradientMode.Vertical)
                     g.FillRectangle(OuterTopBrush, TopRect)
                     g.FillRectangle(OuterBottomBrush, BottomRect)
                     OuterTopBrush.Dispose()
@@ -131,8 +131,8 @@ Partial Public Class CPTabControl
                     BottomBrushRect = BottomRect
                     TopBrushRect.Inflate(1, 1)
                     BottomBrushRect.Inflate(1, 1)
-                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InnerTopBegin, GradientColors.InnerTopEnd, LinearGradientMode.Vertical)
-                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InnerBottomBegin, GradientColors.InnerBottomEnd, LinearGradientMode.Vertical)
+                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.FillTop1, GradientColors.FillTop2, LinearGradientMode.Vertical)
+                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.FillBottom1, GradientColors.FillBottom2, LinearGradientMode.Vertical)
                     MyRect.Inflate(-1, -1)
                     HalfRect = CInt(MyRect.Height / 2)
                     TopRect = New Rectangle(MyRect.X, MyRect.Y, MyRect.Width, HalfRect)
@@ -144,7 +144,7 @@ Partial Public Class CPTabControl
                 End Using
 
             ' Same steps as the Blue case, with darker inner colours.
-            Case SuperHeaderTypeEnum.Black
+            Case Cydalio.Common.Constants.ColorSchemaEnum.Black
                 Dim TopRect, TopBrushRect, BottomRect, BottomBrushRect As Rectangle
                 Dim InnerTopBrush, InnerBottomBrush, OuterTopBrush, OuterBottomBrush As LinearGradientBrush
                 Dim HalfRect As Integer ' toiminta muuttujat
@@ -170,8 +170,8 @@ Partial Public Class CPTabControl
                     BottomBrushRect = BottomRect
                     TopBrushRect.Inflate(1, 1)
                     BottomBrushRect.Inflate(1, 1)
-                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.OuterTopBegin, GradientColors.OuterTopEnd, LinearGradientMode.Vertical)
-                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.OuterBottomBegin, GradientColors.OuterBottomEnd, LinearGradientMode.Vertical)
+                    OuterTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InsideTop1, GradientColors.InsideTop2, LinearGradientMode.Vertical)
+                    OuterBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InsideBottom1, GradientColors.InsideBottom2, LinearGradientMode.Vertical)
                     g.FillRectangle(OuterTopBrush, TopRect)
                     g.FillRectangle(OuterBottomBrush, BottomRect)
                     OuterTopBrush.Dispose()
@@ -185,8 +185,8 @@ Partial Public Class CPTabControl
                     BottomBrushRect = BottomRect
                     TopBrushRect.Inflate(1, 1)
                     BottomBrushRect.Inflate(1, 1)
-                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.InnerTopBegin, GradientColors.InnerTopEnd, LinearGradientMode.Vertical)
-                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.InnerBottomBegin, GradientColors.InnerBottomEnd, LinearGradientMode.Vertical)
+                    InnerTopBrush = New LinearGradientBrush(TopBrushRect, GradientColors.FillTop1, GradientColors.FillTop2, LinearGradientMode.Vertical)
+                    InnerBottomBrush = New LinearGradientBrush(BottomBrushRect, GradientColors.FillBottom1, GradientColors.FillBottom2, LinearGradientMode.Vertical)
                     MyRect.Inflate(-1, -1)
                     HalfRect = CInt(MyRect.Height / 2)
                     TopRect = New Rectangle(MyRect.X, MyRect.Y, MyRect.Width, HalfRect)

@@ -21,11 +21,11 @@ Partial Public Class CPTabControl
         Select Case EventOf
             Case ControlEvents.ModifyTabPos
                 For Each thePage In mvarTabPages
-                    tabRect = thePage.TabRectangle
-                    theLeft = tabRect.Left + Me.PositionOf(PositionIndex.BorderLeft)
-                    theRight = tabRect.Right - Me.PositionOf(PositionIndex.BorderRight)
+                    tabRect = thePage.TabRect
+                    theLeft = tabRect.Left + Me.GetPositioninInt(PositionIndex.BorderLeft)
+                    theRight = tabRect.Right - Me.GetPositioninInt(PositionIndex.BorderRight)
 
-                    If thePage.IsSelected Then
+                    If thePage.Selected Then
                         thebrush = Nothing
                         If thePage.HasColor Then
                             thebrush = New LinearGradientBrush(tabRect, Color.FromArgb(255, 255, 251), Color.FromArgb(255, 235, 166), 1.0F)
@@ -33,11 +33,11 @@ Partial Public Class CPTabControl
                             ' For any other schema the brush stays Nothing and the fill below is
                             ' skipped.
                             Select Case Me.CPColorSchema
-                                Case ColorSchema.Office2007Default
+                                Case CPColorSchemaEnum.Office2007Default
                                     thebrush = New LinearGradientBrush(tabRect, ColorTable.Office2007TabGradientTopColor, ColorTable.Office2007TabGradientBottomColor, 1.0F)
-                                Case ColorSchema.Office2007Classic
+                                Case CPColorSchemaEnum.Office2007Classic
                                     thebrush = New LinearGradientBrush(tabRect, ColorTable.Office2007ClassikSelectedTabGradientTopColor, ColorTable.Office2007ClassikSelectedTabGradientBottomColor, 1.0F)
-                                Case ColorSchema.Office2007DefaultWithSuperTooltip
+                                Case CPColorSchemaEnum.Office2007DefaultWithSuperTooltip
                                     thebrush = New LinearGradientBrush(tabRect, ColorTable.Office2007TooltipTabGradientTopColor, ColorTable.Office2007TooltipTabGradientBottomColor, 1.0F)
                             End Select
                         End If
@@ -100,7 +100,7 @@ Partial Public Class CPTabControl
             Case ControlEvents.ModifyTabPos
                 ' Schemas other than these three leave the tab strip unpainted.
                 Select Case Me.CPColorSchema
-                    Case ColorSchema.Office2007Default
+                    Case CPColorSchemaEnum.Office2007Default
                         bkGround = New SolidBrush(mvarTabAreaColor)
                         Try
                             g.FillRectangle(bkGround, Me.mvarPanelTabsRect)
@@ -108,7 +108,7 @@ Partial Public Class CPTabControl
                             If Not bkGround Is Nothing Then bkGround.Dispose()
                         End Try
                         ControlPaint.DrawBorder(e.Graphics, Me.mvarPanelTabsRect, Color.FromArgb(152, 186, 230), ButtonBorderStyle.Solid)
-                    Case ColorSchema.Office2007Classic
+                    Case CPColorSchemaEnum.Office2007Classic
                         bkGround2 = New SolidBrush(ColorTable.Office2007ClassikSelectedTabGradientBottomColor)
                         Try
                             g.FillRectangle(bkGround2, Me.mvarPanelTabsRect)
@@ -116,7 +116,7 @@ Partial Public Class CPTabControl
                             If Not bkGround2 Is Nothing Then bkGround2.Dispose()
                         End Try
                         ControlPaint.DrawBorder(e.Graphics, Me.mvarPanelTabsRect, Color.FromArgb(152, 186, 230), ButtonBorderStyle.Solid)
-                    Case ColorSchema.Office2007DefaultWithSuperTooltip
+                    Case CPColorSchemaEnum.Office2007DefaultWithSuperTooltip
                         bkGround3 = New SolidBrush(ColorTable.Office2007TooltipTabGradientBottomColor)
                         Try
                             g.FillRectangle(bkGround3, Me.mvarPanelTabsRect)
@@ -182,7 +182,7 @@ Partial Public Class CPTabControl
 
         If Me.mvarTabPages.Count > 0 Then
             For Each MyPage In Me.mvarTabPages
-                tempx = MyPage.TabRectangle
+                tempx = MyPage.TabRect
                 ' X excludes Right but Y includes Bottom, so the row at Bottom still counts as a
                 ' hit.
                 If TestPoint.X >= tempx.X AndAlso TestPoint.X < tempx.Right AndAlso TestPoint.Y >= tempx.Y AndAlso TestPoint.Y <= tempx.Bottom Then
@@ -212,8 +212,8 @@ Partial Public Class CPTabControl
         Dim CPHeaderFont As Font
         Dim d As StringFormat
         ' mvarSuperHeader must be set before this is called, because its font and colour are used.
-        CPHeaderFont = Me.mvarSuperHeader.HeaderFont
-        colorForTextOfHeader = Me.mvarSuperHeader.TextColor
+        CPHeaderFont = Me.mvarSuperHeader.Font
+        colorForTextOfHeader = Me.mvarSuperHeader.ForeColor
 
         brushForHeader = New SolidBrush(colorForTextOfHeader)
         d = New StringFormat()
@@ -243,7 +243,7 @@ Partial Public Class CPTabControl
         Dim theRight As Integer
         ' The background and the control border are painted before the empty-pages check, so a
         ' control with no pages still gets them.
-        b = New SolidBrush(Me.PanelsBackcolor)
+        b = New SolidBrush(Me.BackColor)
         Try
             e.Graphics.FillRectangle(b, Me.mvarPanelAreaRect)
         Finally
@@ -263,13 +263,13 @@ Partial Public Class CPTabControl
         If Me.mvarTabPages Is Nothing OrElse mvarTabPages.Count <= 0 Then Exit Sub
 
         For Each thePage In Me.mvarTabPages
-            theRect = thePage.TabRectangle
+            theRect = thePage.TabRect
 
-            e.Graphics.FillRectangle(New SolidBrush(Me.PanelsBackcolor), theRect)
+            e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), theRect)
             ControlPaint.DrawBorder3D(e.Graphics, theRect, Border3DStyle.RaisedInner)
 
-            theLeft = theRect.Left + Me.PositionOf(PositionIndex.BorderLeft)
-            theRight = theRect.Right - Me.PositionOf(PositionIndex.BorderRight)
+            theLeft = theRect.Left + Me.GetPositioninInt(PositionIndex.BorderLeft)
+            theRight = theRect.Right - Me.GetPositioninInt(PositionIndex.BorderRight)
 
             Me.DrawTabPicture(theRect, thePage, e.Graphics, theRight, theLeft)
             Me.DrawNavigatorTabClosebutton(theRect, thePage, e.Graphics, theRight, theLeft)

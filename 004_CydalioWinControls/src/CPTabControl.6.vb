@@ -140,8 +140,8 @@ Partial Public Class CPTabControl
             End Select
 
             ' Find the left and right positions inside the tab
-            MyImageLeft = MyRectTab.Left + GetPosition(CPTabControl.PositionIndex.BorderLeft)
-            MyTextRight = MyRectTab.Right - GetPosition(CPTabControl.PositionIndex.BorderRight)
+            MyImageLeft = MyRectTab.Left + GetPositioninInt(CPTabControl.PositionIndex.BorderLeft)
+            MyTextRight = MyRectTab.Right - GetPositioninInt(CPTabControl.PositionIndex.BorderRight)
 
             ' Draw the image or icon
             DrawOutlookTabPicture(MyRectTab, MyPage, e.Graphics, MyTextRight, MyImageLeft)
@@ -182,11 +182,11 @@ Partial Public Class CPTabControl
                 bm.MakeTransparent()
 
                 ' If even the left image gap does not fit, nothing is drawn.
-                If xDraw + GetPosition(CPTabControl.PositionIndex.ImageGapLeft) <= xMax Then
+                If xDraw + GetPositioninInt(CPTabControl.PositionIndex.ImageGapLeft) <= xMax Then
 
-                    xDraw += GetPosition(CPTabControl.PositionIndex.ImageGapLeft)
+                    xDraw += GetPositioninInt(CPTabControl.PositionIndex.ImageGapLeft)
 
-                    yTop = rectTab.Top + GetPosition(CPTabControl.PositionIndex.ImageGapTop) + mvarImageGapTopExtra
+                    yTop = rectTab.Top + GetPositioninInt(CPTabControl.PositionIndex.ImageGapTop) + mvarImageGapTopExtra
 
                     ' Do we have enough space to draw the whole image
                     If xDraw + mvarImageWidth <= xMax Then
@@ -200,7 +200,7 @@ Partial Public Class CPTabControl
                         End If
 
                         ' This can pass xMax; the caption is then skipped.
-                        xDraw += mvarImageWidth + GetPosition(CPTabControl.PositionIndex.ImageGapRight)
+                        xDraw += mvarImageWidth + GetPositioninInt(CPTabControl.PositionIndex.ImageGapRight)
 
                     Else
                         ' Find out maximum space for drawing
@@ -274,14 +274,14 @@ Partial Public Class CPTabControl
         ' An ampersand in the caption underlines the next character.
         MyStringFormat.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Show
 
-        MyTop = MyRectTab.Top + GetPosition(CPTabControl.PositionIndex.ImageGapTop)
+        MyTop = MyRectTab.Top + GetPositioninInt(CPTabControl.PositionIndex.ImageGapTop)
         ' Only the height of the text box uses MyTop and MyBottom; y is centred on the font height
         ' instead. The fixed 6 keeps the box clear of the lower edge.
-        MyBottom = MyRectTab.Bottom - 6 - GetPosition(CPTabControl.PositionIndex.BorderBottom)
+        MyBottom = MyRectTab.Bottom - 6 - GetPositioninInt(CPTabControl.PositionIndex.BorderBottom)
 
-        MyTop += GetPosition(CPTabControl.PositionIndex.TextOffset)
+        MyTop += GetPositioninInt(CPTabControl.PositionIndex.TextOffset)
 
-        xDraw += GetPosition(CPTabControl.PositionIndex.TextGapLeft)
+        xDraw += GetPositioninInt(CPTabControl.PositionIndex.TextGapLeft)
 
         If xDraw < xMax Then
 

@@ -91,12 +91,12 @@ Partial Public Class CPTabControl
 
         If mvarTabPages.Count > 0 Then
             For Each tabPage As CPTabPage In mvarTabPages
-                Dim rectTab As Rectangle = tabPage.Rect
+                Dim rectTab As Rectangle = tabPage.TabRect
                 ' The toolbar highlight is inset 2 px top and bottom. A 24 px tab gives a 20 px
                 ' box starting at Y + 2.
                 Dim rectTabTool As New Rectangle(rectTab.X, rectTab.Y + 2, rectTab.Width, rectTab.Height - 4)
-                Dim xDraw As Integer = rectTab.Left + BorderSizeG(PositionIndex.BorderLeft)
-                Dim xMax As Integer = rectTab.Right - BorderSizeG(PositionIndex.BorderRight)
+                Dim xDraw As Integer = rectTab.Left + GetPositioninInt(PositionIndex.BorderLeft)
+                Dim xMax As Integer = rectTab.Right - GetPositioninInt(PositionIndex.BorderRight)
 
                 If tabPage.Selected Then
                     Using b16 As New SolidBrush(TabAreaColor)
@@ -172,13 +172,13 @@ Partial Public Class CPTabControl
         ' tbaStandard.
         Select Case CInt(mvarTabLook)
             Case 2
-                PaintForOfficeXP(e)
+                PaintForBox(e)
             Case 3
-                PaintForVisualStudio(e)
+                PaintForOutlook(e)
             Case 4
-                PaintForWhidbey(e)
-            Case 5
                 PaintForToolbar(e)
+            Case 5
+                PaintForNavigator(e)
         End Select
 
         If mvarTabLook <> TabLookEnum.tbaStandard Then
@@ -215,16 +215,16 @@ Partial Public Class CPTabControl
         If Not mvarHidetabs Then
             If mvarPositionTop Then
                 x = mvarPanelTabsRect.Left
-                y = mvarPanelTabsRect.Bottom - BorderSizeG(PositionIndex.BorderTop)
+                y = mvarPanelTabsRect.Bottom - GetPositioninInt(PositionIndex.BorderTop)
                 w = mvarPanelTabsRect.Width
-                h = mvarPanelTabsRect.Bottom - BorderSizeG(PositionIndex.BorderTop)
+                h = mvarPanelTabsRect.Bottom - GetPositioninInt(PositionIndex.BorderTop)
                 e.Graphics.DrawLine(New Pen(mvarDrawBorderColor), x, y, w, h)
                 DrawTopTabPages(e, e.Graphics)
             Else
                 x = mvarPanelTabsRect.Left
-                y = mvarPanelTabsRect.Top - BorderSizeG(PositionIndex.BorderBottom)
+                y = mvarPanelTabsRect.Top - GetPositioninInt(PositionIndex.BorderBottom)
                 w = mvarPanelTabsRect.Width
-                h = mvarPanelTabsRect.Top - BorderSizeG(PositionIndex.BorderBottom)
+                h = mvarPanelTabsRect.Top - GetPositioninInt(PositionIndex.BorderBottom)
                 e.Graphics.DrawLine(New Pen(mvarDrawBorderColor), x, y, w, h)
                 DrawBottomTabPages(e, e.Graphics)
             End If
@@ -247,7 +247,7 @@ Partial Public Class CPTabControl
         Dim xMax As Integer
 
         For Each page As CPTabPage In mvarTabPages
-            Dim rectTab As Rectangle = page.Rect
+            Dim rectTab As Rectangle = page.TabRect
             If page.Selected Then
                 Using sb As New SolidBrush(BackColor)
                     g.FillRectangle(sb, rectTab)
@@ -266,14 +266,14 @@ Partial Public Class CPTabControl
                 g.DrawLine(New Pen(mvarDrawBorderColor), rectTab.Left, rectTab.Bottom - 1, rectTab.Right, rectTab.Bottom - 1)
                 If mvarDrawSeperator Then
                     Using pSeperator As New Pen(mvarTextInactiveColor)
-                        g.DrawLine(pSeperator, rectTab.Right, rectTab.Top + 2, rectTab.Right, rectTab.Bottom - BorderSizeG(PositionIndex.PagesGapBottom) - 1)
+                        g.DrawLine(pSeperator, rectTab.Right, rectTab.Top + 2, rectTab.Right, rectTab.Bottom - GetPositioninInt(PositionIndex.PagesGapBottom) - 1)
                     End Using
                 End If
             End If
             ' Picture and text share the width between the left and right borders, and they are
             ' drawn in that order.
-            xDraw = rectTab.Left + BorderSizeG(PositionIndex.BorderLeft)
-            xMax = rectTab.Right - BorderSizeG(PositionIndex.BorderRight)
+            xDraw = rectTab.Left + GetPositioninInt(PositionIndex.BorderLeft)
+            xMax = rectTab.Right - GetPositioninInt(PositionIndex.BorderRight)
             DrawTabPicture(rectTab, page, g, xMax, xDraw)
             DrawTabText(rectTab, page, g, xMax, xDraw)
         Next

@@ -35,11 +35,11 @@ Partial Public Class CPTabControl
         If mvarTabPages.Count <= 0 Then Exit Sub
 
         For Each mypage In mvarTabPages
-            rect = GetTabRect(mypage)
+            rect = mypage.TabRect
 
             Dim bSelectedPage As Boolean
 
-            bSelectedPage = TabPageIsSelected(mypage)
+            bSelectedPage = mypage.Selected
 
             If bSelectedPage Then
                 BrushNormal = New SolidBrush(TextColor)
@@ -145,7 +145,7 @@ Partial Public Class CPTabControl
         If Not bDrawText Then Exit Sub
 
         Font1 = Me.Font()
-        bSelPage = TabPageIsSelected(MyPage)
+        bSelPage = MyPage.Selected
 
         If bSelPage Then
             bDrawSelectedFont = mvarBoldSelected

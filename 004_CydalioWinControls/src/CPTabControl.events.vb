@@ -269,7 +269,7 @@ Partial Public Class CPTabControl
         MyAnyToShow = False
         ' Paired with the RemoveHandler in OnPageRemoving; without it, re-inserting a page would
         ' attach the handler twice.
-        AddHandler MyPage.PropertyChanged, AddressOf OnPagePropertyChanged
+        AddHandler MyPage.PropertyChangeEvent, AddressOf OnPagePropertyChanged
         AddTabPage(MyPage)
 
         'Select the new page if nothing is selected yet
@@ -321,7 +321,7 @@ Partial Public Class CPTabControl
 
         ' Detached before any deselection so this control ignores property changes the page makes
         ' while it leaves.
-        RemoveHandler MyPage.PropertyChanged, AddressOf OnPagePropertyChanged
+        RemoveHandler MyPage.PropertyChangeEvent, AddressOf OnPagePropertyChanged
         RemoveTabPage(MyPage)
 
         ' Reset on every removal, so the flag only reflects the page currently being removed.

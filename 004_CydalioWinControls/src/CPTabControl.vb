@@ -122,7 +122,7 @@ Partial Public Class CPTabControl
             Dim TabPen As Pen
 
             For Each OutlookTabItem In mvarTabPages
-                BackRectF = OutlookTabItem.MayBeSelectedTextRect
+                BackRectF = OutlookTabItem.TabRect
 
                 ' With tabs on top, the box moves down one pixel and loses one pixel of height.
                 ' Otherwise it keeps its Y and loses two. For Y = 10 and Height = 20, top gives 11
@@ -161,7 +161,7 @@ Partial Public Class CPTabControl
                     ' gap so it doesn't reach the page area.
                     If (mvarDrawSeperator = True) Then
                         TabPen = New Pen(mvarTextInactiveColor)
-                        e.Graphics.DrawLine(TabPen, BackRectF.Right, BackRectF.Top + 2, BackRectF.Right, BackRectF.Bottom - WidthOf(PositionIndex.PagesGapBottom) - 1)
+                        e.Graphics.DrawLine(TabPen, BackRectF.Right, BackRectF.Top + 2, BackRectF.Right, BackRectF.Bottom - GetPositioninInt(PositionIndex.PagesGapBottom) - 1)
                     End If
                 End If
 
@@ -174,8 +174,8 @@ Partial Public Class CPTabControl
                 BackRectF.Height = PageHeight - 1
 
                 'draw the tab item picture and text
-                BackLeft = BackRectF.Left + WidthOf(PositionIndex.BorderLeft)
-                PageRight = BackRectF.Right - WidthOf(PositionIndex.BorderRight)
+                BackLeft = BackRectF.Left + GetPositioninInt(PositionIndex.BorderLeft)
+                PageRight = BackRectF.Right - GetPositioninInt(PositionIndex.BorderRight)
                 DrawTabPicture(BackRectF, OutlookTabItem, e.Graphics, PageRight, BackLeft)
                 DrawTabText(BackRectF, OutlookTabItem, e.Graphics, PageRight, BackLeft)
             Next OutlookTabItem
@@ -217,11 +217,11 @@ Partial Public Class CPTabControl
     Protected Overridable Sub PaintForNavigator(ByVal e As PaintEventArgs)
         Select Case Me.ColorSchema
             Case ColorSchemaEnum.Blue, ColorSchemaEnum.BlueGlass
-                BackColor = ColorSchemas.BlueBackColor
+                BackColor = BluePanelColor()
             Case ColorSchemaEnum.Silver, ColorSchemaEnum.SilverGlass
-                BackColor = ColorSchemas.SilverBackColor
+                BackColor = SilverPanelColor()
             Case ColorSchemaEnum.Olive, ColorSchemaEnum.OliveGlass
-                BackColor = ColorSchemas.OliveBackColor
+                BackColor = OlivePanelColor()
             Case Else
                 Using GroupBackground As New SolidBrush(BackColor)
                     e.Graphics.FillRectangle(GroupBackground, mvarPanelAreaRect)
@@ -230,15 +230,15 @@ Partial Public Class CPTabControl
 
         Select Case Me.ColorSchema
             Case ColorSchemaEnum.Blue, ColorSchemaEnum.BlueGlass
-                Using GroupBackground As New SolidBrush(ColorSchemas.BlueBackColor)
+                Using GroupBackground As New SolidBrush(BluePanelColor())
                     e.Graphics.FillRectangle(GroupBackground, mvarPanelAreaRect)
                 End Using
             Case ColorSchemaEnum.Silver, ColorSchemaEnum.SilverGlass
-                Using GroupBackground As New SolidBrush(ColorSchemas.SilverBackColor)
+                Using GroupBackground As New SolidBrush(SilverPanelColor())
                     e.Graphics.FillRectangle(GroupBackground, mvarPanelAreaRect)
                 End Using
             Case ColorSchemaEnum.Olive, ColorSchemaEnum.OliveGlass
-                Using GroupBackground As New SolidBrush(ColorSchemas.OliveBackColor)
+                Using GroupBackground As New SolidBrush(OlivePanelColor())
                     e.Graphics.FillRectangle(GroupBackground, mvarPanelAreaRect)
                 End Using
             Case Else
@@ -252,15 +252,15 @@ Partial Public Class CPTabControl
         If mvarDrawBorder Then
             Select Case Me.ColorSchema
                 Case ColorSchemaEnum.Blue, ColorSchemaEnum.BlueGlass
-                    Using P As New Pen(ColorSchemas.BlueBorderColor)
+                    Using P As New Pen(BlueBorderColor())
                         e.Graphics.DrawRectangle(P, 0, 0, Me.Width - 1, Me.Height - 1)
                     End Using
                 Case ColorSchemaEnum.Silver, ColorSchemaEnum.SilverGlass
-                    Using P As New Pen(ColorSchemas.SilverBorderColor)
+                    Using P As New Pen(SilverBorderColor())
                         e.Graphics.DrawRectangle(P, 0, 0, Me.Width - 1, Me.Height - 1)
                     End Using
                 Case ColorSchemaEnum.Olive, ColorSchemaEnum.OliveGlass
-                    Using P As New Pen(ColorSchemas.OliveBorderColor)
+                    Using P As New Pen(OliveBorderColor())
                         e.Graphics.DrawRectangle(P, 0, 0, Me.Width - 1, Me.Height - 1)
                     End Using
                 Case Else

@@ -36,6 +36,12 @@ Public Class CPTabPage
 	Protected mvarPageVisibleBounds As Rectangle
 	Private mvarToolTip As String
 
+	Public Sub New()
+		InitializeComponent()
+		mvarTitle = PAGE_DEFAULT_TITLE
+		mvarPageVisible = True
+	End Sub
+
 #Region " Public properties "
 	Public Property Title() As String
 		Get
@@ -190,6 +196,15 @@ Public Class CPTabPage
 			mvarPageVisibleBounds = Value
 		End Set
 	End Property
+
+	' The tab's rectangle in the owner, where it is drawn and hit.
+	Friend Property TabRect() As Rectangle
+
+	' The tab is drawn in the highlighted colours.
+	Friend Property HasColor() As Boolean
+
+	' Where the owner starts showing the parent chain of the hosted control; Nothing starts at the control.
+	Friend Property ParentControl() As Control
 #End Region
 
 	''' <summary>

@@ -1,0 +1,42 @@
+Imports Cydalio.Win.Controls
+Imports Xunit
+
+''' <summary>
+''' The tab control lays its tabs out left to right along the strip, and a click on a tab selects
+''' that tab's page; the cube object and calculated member forms switch their pages this way.
+''' </summary>
+Public Class TabControlTests
+
+    Private Class ClickedTabControl
+        Inherits CPTabControl
+        Public Sub PressAt(ByVal X As Integer, ByVal Y As Integer)
+            OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub ClicksAlongTheStripSelectThePagesInTheirOrder()
+        Dim MyTabs As New ClickedTabControl()
+        Dim MyFirst As New CPTabPage()
+        Dim MySecond As New CPTabPage()
+        Dim FirstX As Integer = -1
+        Dim SecondX As Integer = -1
+        MyFirst.Text = "Sales"
+        MySecond.Text = "Costs"
+        MyTabs.PositionTop = True
+        MyTabs.CPTabPages.Add(MyFirst)
+        MyTabs.CPTabPages.Add(MySecond)
+        MyTabs.Size = New Size(300, 200)
+
+        For X As Integer = 0 To 299
+            MyTabs.PressAt(X, 5)
+            If FirstX < 0 AndAlso MyFirst.Selected Then FirstX = X
+            If SecondX < 0 AndAlso MySecond.Selected Then SecondX = X
+        Next
+
+        Assert.InRange(FirstX, 0, 10)
+        Assert.True(SecondX > FirstX + 20, "second tab starts at " & SecondX)
+        MyTabs.Dispose()
+    End Sub
+
+End Class
