@@ -148,7 +148,7 @@ Namespace OlapParser
                 ' output.
                 For Each MyFunction As ParserFunction In ParserFunctions
                     PreviousSelectMdx = mvarSelectMdx
-                    mvarSelectMdx = MyFunction.Apply(PreviousSelectMdx)
+                    mvarSelectMdx = MyFunction.GetFunctionMdx(PreviousSelectMdx)
                 Next
             End If
 

@@ -71,7 +71,7 @@ Namespace OlapParser
 
 				' Copy taken before Clear, because Parse rebuilds the collection and would
 				' otherwise lose the functions added to it.
-				SearchParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.KeepIntactFunctions, True)
+				SearchParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
 
 			End If
 
@@ -82,7 +82,7 @@ Namespace OlapParser
 
 				Me.MergeHierarchies(SearchParserHierarchies)
 
-				If SearchParserHierarchies IsNot Nothing AndAlso SearchParserHierarchies.Count > 0 AndAlso SearchParserHierarchies.KeepIntactFunctions Then
+				If SearchParserHierarchies IsNot Nothing AndAlso SearchParserHierarchies.Count > 0 AndAlso SearchParserHierarchies.IsFunctionDefined Then
 
 					'Copy the functions of the previous hierarchies to the new ones
 					For Each MyParserHierarchy As ParserHierarchy In SearchParserHierarchies
@@ -213,7 +213,7 @@ Namespace OlapParser
 
 				If Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
 
-					MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.KeepIntactFunctions, True)
+					MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
 
 				End If
 
@@ -226,7 +226,7 @@ Namespace OlapParser
 
 					Me.MergeHierarchies(MyParserHierarchies)
 
-					If MyParserHierarchies IsNot Nothing AndAlso MyParserHierarchies.Count > 0 AndAlso MyParserHierarchies.KeepIntactFunctions Then
+					If MyParserHierarchies IsNot Nothing AndAlso MyParserHierarchies.Count > 0 AndAlso MyParserHierarchies.IsFunctionDefined Then
 
 						'Copy the functions of the previous hierarchies to the new ones
 						For Each MyParserHierarchy As ParserHierarchy In MyParserHierarchies

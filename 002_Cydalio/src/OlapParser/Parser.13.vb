@@ -43,7 +43,7 @@ Namespace OlapParser
                             Dim MyTargetHierarchy As ParserHierarchy = Me.ParserHierarchies(MyParserHierarchy.UniqueName)
                             If MyParserHierarchy.ParserFunctions.Count > 0 And MyTargetHierarchy Is Nothing = False Then
                                 For Each MyParserFunction In MyParserHierarchy.ParserFunctions
-                                    MyTargetHierarchy.ParserFunctions.Add(MyParserFunction.ThisValue)
+                                    MyTargetHierarchy.ParserFunctions.Add(MyParserFunction.Clone)
                                 Next MyParserFunction
                             End If
                         Next
@@ -90,7 +90,7 @@ Namespace OlapParser
                         If MyParserHierarchy.ParserFunctions.Count > 0 And MyParserHierarchy.UniqueName <> MyHierarchy.UniqueName Then
                             If Me.ParserHierarchies(MyParserHierarchy.UniqueName) Is Nothing = False Then
                                 For Each MyParserFunction In MyParserHierarchy.ParserFunctions
-                                    Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(MyParserFunction.ThisValue)
+                                    Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(MyParserFunction.Clone)
                                 Next MyParserFunction
                             End If
                         End If
@@ -135,7 +135,7 @@ Namespace OlapParser
                         If MyParserHierarchy.ParserFunctions.Count > 0 And MyParserHierarchy.UniqueName <> MyHierarchy.UniqueName Then
                             If Me.ParserHierarchies(MyParserHierarchy.UniqueName) Is Nothing = False Then
                                 For Each MyParserFunction In MyParserHierarchy.ParserFunctions
-                                    Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(MyParserFunction.ThisValue)
+                                    Me.ParserHierarchies(MyParserHierarchy.UniqueName).ParserFunctions.Add(MyParserFunction.Clone)
                                 Next MyParserFunction
                             End If
                         End If

@@ -239,9 +239,9 @@ Partial Public Class Parser
 		MyBoolean = (Me.ParserFunctions IsNot Nothing) AndAlso (mvarParserFunctions.Count > 0)
 		If MyBoolean Then
 			For Each MyFunction As ParserFunction In mvarParserFunctions
-				MyBoolean = MyFunction.MdxCommand <> ""
+				MyBoolean = MyFunction.WithExpression <> ""
 				If MyBoolean Then
-					MyString = MyString + MyFunction.MdxCommand
+					MyString = MyString + MyFunction.WithExpression
 				End If
 			Next
 		End If

@@ -128,7 +128,7 @@ Partial Public Class Parser
                     If Obj.Type = ParserObjectEnum.CalculatedMember Then
                         If Obj.ServerObject IsNot Nothing AndAlso Obj.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
                             ' The first member of any type other than Normal is enough.
-                            If Not (CType(Obj.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).MyCalculatedMemberType = Cydalio.Connectors.Olap.CalculatedMemberType.Normal) Then
+                            If Not (CType(Obj.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).Type = Cydalio.Connectors.Olap.CalculatedMemberType.Normal) Then
                                 Return True
                             End If
                         End If

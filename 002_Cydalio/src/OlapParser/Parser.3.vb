@@ -45,7 +45,7 @@ Partial Public Class Parser
             If MyParserObject Is Nothing OrElse MyParserObject.ParserHierarchy Is Nothing Then Continue For
             ' Objects on the same hierarchy share one ParserHierarchy, looked up by UniqueName, so
             ' their members collect in a single Items list.
-            mvarParserHierarchies.AddIfNotExists(MyParserObject.ParserHierarchy)
+            mvarParserHierarchies.Add(MyParserObject.ParserHierarchy)
             MyNonFlattenedHierarchy = mvarParserHierarchies(MyParserObject.ParserHierarchy.UniqueName)
             If MyNonFlattenedHierarchy Is Nothing Then Continue For
             MyHierarchyItemText = ""
@@ -108,13 +108,13 @@ Partial Public Class Parser
                 Case ParserObjectEnum.CalculatedSet
                     MyParserObjectType = ParserObjectEnum.CalculatedSet
                     If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CalculatedSet) Then
-                        MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).CalculatedSetExpression
+                        MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).Expression
                         IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedSet).IsMdxFunction
                     End If
                 Case ParserObjectEnum.CVRangeMember
                     MyParserObjectType = ParserObjectEnum.CVRangeMember
                     If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CVRangeMember) Then
-                        MyFunction = CType(MyParserObject.ServerObject, CVRangeMember).RangeFormula
+                        MyFunction = CType(MyParserObject.ServerObject, CVRangeMember).WithMemberExpression
                     End If
                 Case ParserObjectEnum.CVTimeMember
                     MyParserObjectType = ParserObjectEnum.CVTimeMember
@@ -151,7 +151,7 @@ Partial Public Class Parser
                         If MyNamedSet.Heirarchies.Count > 1 Then
                             For Each MyHierarchy In MyNamedSet.Heirarchies
                                 MySwitch = Not String.Equals(MyHierarchy.UniqueName, MyNonFlattenedHierarchy.Hierarchy.UniqueName)
-                                If MySwitch Then mvarParserHierarchies.AddIfNotExists(New ParserHierarchy(MyHierarchy))
+                                If MySwitch Then mvarParserHierarchies.Add(New ParserHierarchy(MyHierarchy))
                             Next
                         End If
 
@@ -201,7 +201,7 @@ Partial Public Class Parser
         MyTempParserHierarchies = Nothing
         MySwitch = Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0
         ' The snapshot must be taken before Clear, because the rebuild discards the current items.
-        If MySwitch Then MyTempParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsInterleaved, True)
+        If MySwitch Then MyTempParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
 
         mvarParserObjects = mvarParserObjects.Add(MyHierarchies)
         Me.ParserHierarchies.Clear()
@@ -215,7 +215,7 @@ Partial Public Class Parser
         Me.ApplyHierarchySettings(MyTempParserHierarchies)
 
         ' Earlier items are carried over only when the previous layout was interleaved.
-        MySwitch = MyTempParserHierarchies IsNot Nothing AndAlso MyTempParserHierarchies.Count > 0 AndAlso MyTempParserHierarchies.IsInterleaved
+        MySwitch = MyTempParserHierarchies IsNot Nothing AndAlso MyTempParserHierarchies.Count > 0 AndAlso MyTempParserHierarchies.IsFunctionDefined
         If Not MySwitch Then Exit Sub
 
         ' Old items are cloned and appended after the new ones. Hierarchies missing from the

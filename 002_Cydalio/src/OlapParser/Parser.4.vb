@@ -24,7 +24,7 @@ Namespace OlapParser
                 LHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
             End If
 
-            Me.ParserHierarchies.RemoveAll()
+            Me.ParserHierarchies.Clear()
 
             Me.ExtractHierarchies()
 
@@ -48,7 +48,7 @@ Namespace OlapParser
 
                     ' Old and new hierarchies are matched by unique name. An old hierarchy with no
                     ' match loses its functions.
-                    Ha = Me.ParserHierarchies.HierarchyByUniqueName(Hi.UniqueName)
+                    Ha = Me.ParserHierarchies.Item(Hi.UniqueName)
 
                     If Hi.ParserFunctions.Count > 0 And (Not Ha Is Nothing) Then
 
@@ -130,7 +130,7 @@ Namespace OlapParser
 
                 If LOk Then
 
-                    LParserHierarchy1 = Me.mvarParserHierarchies.HierarchyByUniqueName(LParserObject.ParserHierarchy.UniqueName)
+                    LParserHierarchy1 = Me.mvarParserHierarchies.Item(LParserObject.ParserHierarchy.UniqueName)
 
                     LOk = Not LParserHierarchy1 Is Nothing
 
@@ -152,11 +152,11 @@ Namespace OlapParser
 
                             ' This is an exact type check, so a subclass of CalculatedMember is
                             ' not handled here.
-                            If Not LParserObject.Member Is Nothing AndAlso LParserObject.Member.GetType Is GetType(CalculatedMember) Then
+                            If Not LParserObject.ServerObject Is Nothing AndAlso LParserObject.ServerObject.GetType Is GetType(CalculatedMember) Then
 
-                                Dim LMember1 As CalculatedMember = LParserObject.Member
+                                Dim LMember1 As CalculatedMember = LParserObject.ServerObject
 
-                                Select Case LMember1.CalculatedMemberType
+                                Select Case LMember1.Type
 
                                     Case CalculatedMemberType.WithMemberStringExpression
 

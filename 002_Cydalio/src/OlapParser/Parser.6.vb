@@ -9,7 +9,7 @@ Partial Public Class Parser
         Optional ByVal MyRebuild As Boolean = False) As Boolean
         ' _CrossProduct picks the builder; both receive the same axis and rebuild flag, and either
         ' result is returned.
-        If _CrossProduct Then
+        If mvarUseCrossProduct Then
             PrepareMdx = PrepareMdxCrossProduct(MyPivotAxisIndex, MyRebuild)
         Else
             PrepareMdx = PrepareMdxCrossJoin(MyPivotAxisIndex, MyRebuild)

@@ -40,7 +40,7 @@ Namespace OlapParser
             ' Rebuild runs before the checks below, so a rebuild that yields no hierarchies still
             ' ends with a False result.
             If MyRebuild Then
-                RebuildHierarchies()
+                Rebuild()
             End If
 
             If mvarParserHierarchies Is Nothing Then
@@ -51,7 +51,7 @@ Namespace OlapParser
                 Return result
             End If
 
-            If UseGenerateSyntax() Then
+            If UseGenerateFunction Then
 
                 Select Case mvarParserHierarchies.Count
 
@@ -218,7 +218,7 @@ Namespace OlapParser
             ' it, so reordering ParserFunctions can change the result.
             If Not String.IsNullOrEmpty(mvarSelectMdx) AndAlso ParserFunctions IsNot Nothing AndAlso ParserFunctions.Count > 0 Then
                 For Each currentFunction As ParserFunction In ParserFunctions
-                    mvarSelectMdx = currentFunction.Parse(mvarSelectMdx)
+                    mvarSelectMdx = currentFunction.GetFunctionMdx(mvarSelectMdx)
                 Next
             End If
 
@@ -229,56 +229,56 @@ Namespace OlapParser
                 ' PROPERTIES.
                 mvarSetExpression = mvarSelectMdx
 
-                If PivotProperties.Count > 0 Then
+                If mvarInsertProperties IsNot Nothing AndAlso mvarInsertProperties.Count > 0 Then
                     setExpression = String.Empty
                     unionExpression = String.Empty
 
                     ' Properties are handled in collection order. The first total found wraps
-                    ' GetBaseSet(), and each later one wraps the Union built so far. Top/Left
+                    ' mvarSetExpression, and each later one wraps the Union built so far. Top/Left
                     ' totals go in front and Bottom/Right totals go behind. For example,
                     ' InsertSumTop then InsertAverageBottom gives Union(Union(sum, base),
                     ' average).
-                    For Each currentProperty As PivotProperty In PivotProperties
+                    For Each currentProperty As PivotProperty In mvarInsertProperties
                         Select Case currentProperty.Name
 
                             Case "InsertSumTop", "InsertSumLeft"
-                                setExpression = GetSumSet()
+                                setExpression = GetSumTopBottomMdx()
                                 ' An empty sum set is skipped, so it adds no Union level.
                                 If Not String.IsNullOrEmpty(setExpression) Then
                                     If Not String.IsNullOrEmpty(unionExpression) Then
                                         unionExpression = "Union( " & setExpression & "," & unionExpression & ")"
                                     Else
-                                        unionExpression = "Union( " & setExpression & "," & GetBaseSet() & ")"
+                                        unionExpression = "Union( " & setExpression & "," & mvarSetExpression & ")"
                                     End If
                                 End If
 
                             Case "InsertSumBottom", "InsertSumRight"
-                                setExpression = GetSumSet()
+                                setExpression = GetSumTopBottomMdx()
                                 If Not String.IsNullOrEmpty(setExpression) Then
                                     If Not String.IsNullOrEmpty(unionExpression) Then
                                         unionExpression = "Union( " & unionExpression & "," & setExpression & ")"
                                     Else
-                                        unionExpression = "Union( " & GetBaseSet() & "," & setExpression & ")"
+                                        unionExpression = "Union( " & mvarSetExpression & "," & setExpression & ")"
                                     End If
                                 End If
 
                             Case "InsertAverageTop", "InsertAverageLeft"
-                                setExpression = GetAverageSet()
+                                setExpression = GetAverageTopBottomMdx()
                                 If Not String.IsNullOrEmpty(setExpression) Then
                                     If Not String.IsNullOrEmpty(unionExpression) Then
                                         unionExpression = "Union( " & setExpression & "," & unionExpression & ")"
                                     Else
-                                        unionExpression = "Union( " & setExpression & "," & GetBaseSet() & ")"
+                                        unionExpression = "Union( " & setExpression & "," & mvarSetExpression & ")"
                                     End If
                                 End If
 
                             Case "InsertAverageBottom", "InsertAverageRight"
-                                setExpression = GetAverageSet()
+                                setExpression = GetAverageTopBottomMdx()
                                 If Not String.IsNullOrEmpty(setExpression) Then
                                     If Not String.IsNullOrEmpty(unionExpression) Then
                                         unionExpression = "Union( " & unionExpression & "," & setExpression & ")"
                                     Else
-                                        unionExpression = "Union( " & GetBaseSet() & "," & setExpression & ")"
+                                        unionExpression = "Union( " & mvarSetExpression & "," & setExpression & ")"
                                     End If
                                 End If
 
@@ -298,7 +298,7 @@ Namespace OlapParser
 
                     ' The slicer gets dimension properties but no ON AXIS clause.
                     Case PivotAxisIndex.Slicer
-                        BuildMemberPropertyClause()
+                        ExtractParserMemberProperties()
                         ' The DIMENSION PROPERTIES keyword is added only when
                         ' BuildMemberPropertyClause left a non-empty clause.
                         If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
@@ -307,7 +307,7 @@ Namespace OlapParser
                         End If
 
                     Case PivotAxisIndex.Columns
-                        BuildMemberPropertyClause()
+                        ExtractParserMemberProperties()
                         If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
                             mvarSelectMdx &= "|DIMENSION PROPERTIES|"
                             mvarSelectMdx &= mvarMemberPropertyClause
@@ -315,7 +315,7 @@ Namespace OlapParser
                         mvarSelectMdx &= "ON AXIS(0) |"
 
                     Case PivotAxisIndex.Rows
-                        BuildMemberPropertyClause()
+                        ExtractParserMemberProperties()
                         If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
                             mvarSelectMdx &= "|DIMENSION PROPERTIES|"
                             mvarSelectMdx &= mvarMemberPropertyClause

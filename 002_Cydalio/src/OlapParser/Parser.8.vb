@@ -41,7 +41,7 @@ Partial Public Class Parser
         ' Rebuilding runs before the empty checks, so a rebuild that yields no hierarchies makes
         ' this call return False.
         If MyRebuild Then
-            RebuildParserHierarchies()
+            Rebuild()
         End If
 
         If mvarParserHierarchies Is Nothing Then
@@ -54,7 +54,7 @@ Partial Public Class Parser
 
         ' With Generate, each hierarchy after the first is nested against the ones before it;
         ' otherwise the sets are cross-joined with "*".
-        If UseGenerate Then
+        If UseGenerateFunction Then
 
             vHierarchyCount = mvarParserHierarchies.Count
 
@@ -168,7 +168,7 @@ Partial Public Class Parser
         If Not String.IsNullOrEmpty(mvarSelectMdx) AndAlso ParserFunctions IsNot Nothing AndAlso ParserFunctions.Count > 0 Then
             For Each vParserFunction In ParserFunctions
                 vOldHoldingMdx = mvarSelectMdx
-                mvarSelectMdx = vParserFunction.Apply(vOldHoldingMdx)
+                mvarSelectMdx = vParserFunction.GetFunctionMdx(vOldHoldingMdx)
             Next
         End If
 
@@ -179,12 +179,12 @@ Partial Public Class Parser
             mvarSetExpression = mvarSelectMdx
 
             'apply totals
-            If PivotProperties.Count > 0 Then
+            If mvarInsertProperties IsNot Nothing AndAlso mvarInsertProperties.Count > 0 Then
 
                 vTotalFunction = String.Empty
                 vSetExpression = String.Empty
 
-                For Each vDimProperty In PivotProperties
+                For Each vDimProperty In mvarInsertProperties
 
                     ' Top and Left totals go before the set, Bottom and Right totals go after it.
                     ' Other property names are ignored, and a property whose total text is empty
@@ -193,7 +193,7 @@ Partial Public Class Parser
 
                         Case "InsertSumTop", "InsertSumLeft"
 
-                            vTotalFunction = SumTotalSetMdx
+                            vTotalFunction = GetSumTopBottomMdx()
                             If Not String.IsNullOrEmpty(vTotalFunction) Then
                                 If Not String.IsNullOrEmpty(vSetExpression) Then
                                     ' Only the first total wraps SetExpression; later ones wrap
@@ -208,7 +208,7 @@ Partial Public Class Parser
 
                         Case "InsertSumBottom", "InsertSumRight"
 
-                            vTotalFunction = SumTotalSetMdx
+                            vTotalFunction = GetSumTopBottomMdx()
                             If Not String.IsNullOrEmpty(vTotalFunction) Then
                                 If Not String.IsNullOrEmpty(vSetExpression) Then
                                     vSetExpression = "Union( " & vSetExpression & "," & vTotalFunction & ")"
@@ -219,7 +219,7 @@ Partial Public Class Parser
 
                         Case "InsertAverageTop", "InsertAverageLeft"
 
-                            vTotalFunction = AverageTotalSetMdx
+                            vTotalFunction = GetAverageTopBottomMdx()
                             If Not String.IsNullOrEmpty(vTotalFunction) Then
                                 If Not String.IsNullOrEmpty(vSetExpression) Then
                                     vSetExpression = "Union( " & vTotalFunction & "," & vSetExpression & ")"
@@ -230,7 +230,7 @@ Partial Public Class Parser
 
                         Case "InsertAverageBottom", "InsertAverageRight"
 
-                            vTotalFunction = AverageTotalSetMdx
+                            vTotalFunction = GetAverageTopBottomMdx()
                             If Not String.IsNullOrEmpty(vTotalFunction) Then
                                 If Not String.IsNullOrEmpty(vSetExpression) Then
                                     vSetExpression = "Union( " & vSetExpression & "," & vTotalFunction & ")"
@@ -256,7 +256,7 @@ Partial Public Class Parser
 
                 Case PivotAxisIndex.ColumnAxis
 
-                    BuildMemberPropertyClause()
+                    ExtractParserMemberProperties()
                     If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
                         mvarSelectMdx = mvarSelectMdx & "|DIMENSION PROPERTIES|"
                         mvarSelectMdx = mvarSelectMdx & mvarMemberPropertyClause
@@ -265,7 +265,7 @@ Partial Public Class Parser
 
                 Case PivotAxisIndex.RowAxis
 
-                    BuildMemberPropertyClause()
+                    ExtractParserMemberProperties()
                     If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
                         mvarSelectMdx = mvarSelectMdx & "|DIMENSION PROPERTIES|"
                         mvarSelectMdx = mvarSelectMdx & mvarMemberPropertyClause
@@ -274,7 +274,7 @@ Partial Public Class Parser
 
                 Case PivotAxisIndex.FilterAxis
 
-                    BuildMemberPropertyClause()
+                    ExtractParserMemberProperties()
                     If Not String.IsNullOrEmpty(mvarMemberPropertyClause) Then
                         mvarSelectMdx = mvarSelectMdx & "|DIMENSION PROPERTIES|"
                         mvarSelectMdx = mvarSelectMdx & mvarMemberPropertyClause

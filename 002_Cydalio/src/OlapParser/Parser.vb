@@ -66,7 +66,7 @@ Partial Public Class Parser
         End If
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
             ' The hierarchy clone keeps the source's UseNullable setting.
-            myParser.mvarParserHierarchies = CType(Me.ParserHierarchies, ParserHierarchies).Clone(Me.ParserHierarchies.UseNullable, True)
+            myParser.mvarParserHierarchies = CType(Me.ParserHierarchies, ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
         ' When the source has no functions, the copy's field stays Nothing until ParserFunctions
         ' is first read.
@@ -92,7 +92,7 @@ Partial Public Class Parser
         myParser = New Parser(MyPivotAxisIndex)
         myParser.mvarParserObjects = MyParserObjects
         If MyExtract Then
-            myParser.Extract()
+            myParser.ExtractParserObjects()
         End If
         Return myParser
     End Function
@@ -228,7 +228,7 @@ Partial Public Class Parser
             Dim myCalculatedMembers As Cydalio.Connectors.Olap.CalculatedMembers
             Dim myParserObject As ParserObject = Nothing
 
-            myCalculatedMembers = New Cydalio.Connectors.Olap.CalculatedMembers(MyParserHierarchy)
+            myCalculatedMembers = New Cydalio.Connectors.Olap.CalculatedMembers(MyParserHierarchy.Hierarchy)
             If Me.mvarParserObjects Is Nothing Then
                 mCalculatedMembers = myCalculatedMembers
                 Return mCalculatedMembers
@@ -246,7 +246,7 @@ Partial Public Class Parser
                         ' This is an exact type check, so objects of a type derived from
                         ' CalculatedMember are left out even when flagged as calculated members.
                         If myParserObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
-                            myCalculatedMembers.Add(CType(myParserObject, Cydalio.Connectors.Olap.CalculatedMember))
+                            myCalculatedMembers.Add(CType(myParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember))
                         End If
                     End If
                 End If
