@@ -61,7 +61,7 @@ Partial Public Class Parser
 			MyBooleanGlobal1 = (MyHierarchy.ParserMembers IsNot Nothing) AndAlso (MyHierarchy.ParserMembers.Count > 0)
 			If MyBooleanGlobal1 Then
 				MyAlias = String.Empty
-				For Each MyMember In MyHierarchy._Member
+				For Each MyMember In MyHierarchy.ParserMembers
 					MyBooleanGlobal1 = MyDimensionMembers Is Nothing
 					If MyBooleanGlobal1 Then
 						ReDim MyDimensionMembers(0)

@@ -553,12 +553,12 @@ Public Enum PivotAxisIndex
     Columns = AxisIndexColumn
     ColumnAxis = AxisIndexColumn
     ColumnHeader1 = AxisIndexColumn
-    DataAxis = AxisIndexColumn
+    CategoryAxis = AxisIndexColumn
     Row = AxisIndexRow
     Rows = AxisIndexRow
     RowAxis = AxisIndexRow
     RowHeader1 = AxisIndexRow
-    CategoryAxis = AxisIndexRow
+    DataAxis = AxisIndexRow
     Slicer = AxisIndexFilter
     FilterAxis = AxisIndexFilter
 End Enum

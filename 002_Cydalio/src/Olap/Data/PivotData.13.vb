@@ -31,12 +31,12 @@ Namespace Olap.Data
             ' axis leaves its text empty.
             If Me.PivotAxes.Count > 0 Then
                 columnsText = Me.PivotAxes(0).GetMdxMember
-                columnsProperties = columnsProperties & Me.PivotAxes(0).GetDimensionProperties(True)
+                columnsProperties = columnsProperties & Me.PivotAxes(0).DimensionPropertiesString(True)
             End If
 
             If Me.PivotAxes.Count > 1 Then
                 rowsText = Me.PivotAxes(1).GetMdxMember
-                rowsProperties = rowsProperties & Me.PivotAxes(1).GetDimensionProperties(True)
+                rowsProperties = rowsProperties & Me.PivotAxes(1).DimensionPropertiesString(True)
             End If
 
             Select Case MyMember.AxisIndex

@@ -32,8 +32,8 @@ Namespace Olap.Data
                         If PivotAxes.Count > 0 Then
                             MyMdx = MyMdx & "Extract|"
                             MyMdx = MyMdx & "(|"
-                            MyMdx = MyMdx & PivotAxes(0).MdxWithoutNonEmpty & "|"
-                            MyDimensions = MyDimensions & PivotAxes(0).GetDimensionProperties(True)
+                            MyMdx = MyMdx & PivotAxes(0).NoDimensionPropertiesString & "|"
+                            MyDimensions = MyDimensions & PivotAxes(0).DimensionPropertiesString(True)
                             MyMdx = MyMdx & ",|"
                             MyHeirarchyList = ""
                             ' Joins the hierarchy names with commas. For example, "[A].[B]" and
@@ -91,8 +91,8 @@ Namespace Olap.Data
                             End If
                             MyMdx = MyMdx & "Extract|"
                             MyMdx = MyMdx & "(|"
-                            MyMdx = MyMdx & PivotAxes(1).MdxWithoutNonEmpty & "|"
-                            MyDimensions = MyDimensions & PivotAxes(1).GetDimensionProperties(True)
+                            MyMdx = MyMdx & PivotAxes(1).NoDimensionPropertiesString & "|"
+                            MyDimensions = MyDimensions & PivotAxes(1).DimensionPropertiesString(True)
                             MyMdx = MyMdx & ",|"
                             MyHeirarchyList = ""
                             For Index = 0 To MyHeirarchies.Count - 1

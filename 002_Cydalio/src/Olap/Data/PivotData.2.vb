@@ -148,7 +148,7 @@ Partial Public Class PivotData
       End If
       If Me.PivotAxes IsNot Nothing AndAlso Me.PivotAxes.Count > 0 Then
         For Each lvarPivotAxis As PivotAxis In Me.PivotAxes
-          lvarPivotAxis.SelectedMembers.CleanUp()
+          lvarPivotAxis.PivotHierarchies.CleanUp()
         Next
       End If
     Catch ex As Exception
@@ -213,15 +213,15 @@ Partial Public Class PivotData
     Else
       ' Each level of each hierarchy on Axes(1) adds one fixed column, so hierarchies with 2 and 1
       ' levels give 3.
-      If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).SelectedMembers.Count > 0 Then
-        For Each lvarPivotHierarchy In Me.PivotAxes(1).SelectedMembers
+      If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).PivotHierarchies.Count > 0 Then
+        For Each lvarPivotHierarchy In Me.PivotAxes(1).PivotHierarchies
           lvarCount += lvarPivotHierarchy.PivotLevels.Count
         Next
       End If
       lvarDisplayModeChecked = MyCheckHierarchyDisplayMode
       If lvarDisplayModeChecked Then
-        If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).SelectedMembers.Count > 0 Then
-          For Each lvarPivotHierarchy In Me.PivotAxes(1).SelectedMembers
+        If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).PivotHierarchies.Count > 0 Then
+          For Each lvarPivotHierarchy In Me.PivotAxes(1).PivotHierarchies
             For Each lvarPivotLevel In lvarPivotHierarchy.PivotLevels
               lvarCount = lvarPivotLevel.DataOnlyCellCount
             Next

@@ -16,9 +16,9 @@ Partial Public Class PivotData
     ''' </summary>
     Public ReadOnly Property IsMemberPropertyDefined() As Boolean Implements IPivotData.IsMemberPropertyDefined
         Get
-            If Me.PivotAxes.Count > 0 AndAlso Me.PivotAxes(0).Items.Count > 0 Then
+            If Me.PivotAxes.Count > 0 AndAlso Me.PivotAxes(0).PivotHierarchies.Count > 0 Then
                 IsMemberPropertyDefined = Me.PivotAxes(0).IsPropertiesDefined
-            ElseIf Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).Items.Count > 0 Then
+            ElseIf Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).PivotHierarchies.Count > 0 Then
                 IsMemberPropertyDefined = Me.PivotAxes(1).IsPropertiesDefined
             End If
         End Get
@@ -37,13 +37,13 @@ Partial Public Class PivotData
         Dim strProperties0 As String = ""
 
         If Me.PivotAxes.Count > 0 Then
-            strAxis0 = Me.PivotAxes(0).GetAxisMDX()
-            strProperties0 = strProperties0 & Me.PivotAxes(0).GetDimensionPropertiesMDX(True)
+            strAxis0 = Me.PivotAxes(0).NoDimensionPropertiesString
+            strProperties0 = strProperties0 & Me.PivotAxes(0).DimensionPropertiesString(True)
         End If
 
         If Me.PivotAxes.Count > 1 Then
-            strAxis1 = Me.PivotAxes(1).GetAxisMDX()
-            strProperties1 = strProperties1 & Me.PivotAxes(1).GetDimensionPropertiesMDX(True)
+            strAxis1 = Me.PivotAxes(1).NoDimensionPropertiesString
+            strProperties1 = strProperties1 & Me.PivotAxes(1).DimensionPropertiesString(True)
         End If
 
         ' Only the member's own axis is wrapped in DrilldownMember. The other axis is copied
@@ -55,7 +55,7 @@ Partial Public Class PivotData
                         strMDX = strMDX & "WITH|" & Me.WithClause & "|"
                     End If
                     strMDX = strMDX & "SELECT|"
-                    If Me.NonEmptyCategoryAxis Then
+                    If Me.IsNonEmptyDefinedOnColumn Then
                         strMDX = strMDX & "NON EMPTY|"
                     End If
                     If MyFilterMember Then
@@ -88,7 +88,7 @@ Partial Public Class PivotData
                     ' query.
                     If strAxis1 <> "" Then
                         strMDX = strMDX & ",|"
-                        If Me.NonEmptyDataAxis Then
+                        If Me.IsNonEmptyDefinedOnRow Then
                             strMDX = strMDX & "NON EMPTY|"
                         End If
                         strMDX = strMDX & strAxis1
@@ -117,7 +117,7 @@ Partial Public Class PivotData
                         strMDX = strMDX & "WITH|" & Me.WithClause & "|"
                     End If
                     strMDX = strMDX & "SELECT|"
-                    If Me.NonEmptyCategoryAxis Then
+                    If Me.IsNonEmptyDefinedOnColumn Then
                         strMDX = strMDX & "NON EMPTY|"
                     End If
                     strMDX = strMDX & strAxis0
@@ -127,7 +127,7 @@ Partial Public Class PivotData
                     End If
                     strMDX = strMDX & "|ON AXIS(0)|"
                     strMDX = strMDX & ",|"
-                    If Me.NonEmptyDataAxis Then
+                    If Me.IsNonEmptyDefinedOnRow Then
                         strMDX = strMDX & "NON EMPTY|"
                     End If
                     If MyFilterMember Then

@@ -54,7 +54,7 @@ Namespace Olap.Data
 
                         ' THE VIEW'S COLUMN SETTING APPLIES WHETHER THE NEW SET IS COMBINED OR
                         ' STANDS ALONE.
-                        If Me.NonEmptyOnColumns Then
+                        If Me.IsNonEmptyDefinedOnColumn Then
                             _MDX &= "NON EMPTY|"
                         End If
 
@@ -73,7 +73,7 @@ Namespace Olap.Data
                                 _MDX &= "}|"
                                 _MDX &= ",|"
                                 _MDX &= "{|"
-                                _MDX &= Me.PivotAxes(0).SetExpression & "|"
+                                _MDX &= Me.PivotAxes(0).NoDimensionPropertiesString & "|"
                                 _MDX &= "}|"
                                 _MDX &= ")|"
 
@@ -81,7 +81,7 @@ Namespace Olap.Data
                                 _MDX &= "CrossJoin|"
                                 _MDX &= "(|"
                                 _MDX &= "{|"
-                                _MDX &= Me.PivotAxes(0).SetExpression & "|"
+                                _MDX &= Me.PivotAxes(0).NoDimensionPropertiesString & "|"
                                 _MDX &= "}|"
                                 _MDX &= ",|"
                                 _MDX &= "{|"
@@ -110,7 +110,7 @@ Namespace Olap.Data
                                     _SetAxis0 = String.Empty
                                     _SetAxis0 &= "Extract|"
                                     _SetAxis0 &= "(|"
-                                    _SetAxis0 &= Me.PivotAxes(0).SetExpression & "|"
+                                    _SetAxis0 &= Me.PivotAxes(0).NoDimensionPropertiesString & "|"
                                     _SetAxis0 &= ",|"
                                     _SetAxis0 &= Me.PivotAxes(0).PivotHierarchies(_Index).UniqueName & "|"
                                     _SetAxis0 &= ")|"
@@ -161,7 +161,7 @@ Namespace Olap.Data
                             End If
 
                             ' DIMENSION PROPERTIES
-                            _PropertySet &= Me.PivotAxes(0).GetDimensionProperties(True)
+                            _PropertySet &= Me.PivotAxes(0).DimensionPropertiesString(True)
                             ' THE PROPERTIES COME FROM THE EXISTING COLUMN AXIS. THE CLAUSE IS
                             ' WRITTEN ONLY WHEN THAT AXIS RETURNS ANY.
                             If _PropertySet <> "" Then
@@ -181,7 +181,7 @@ Namespace Olap.Data
 
                         If Me.PivotAxes.Count > 1 Then
                             _MDX &= ",|"
-                            _MDX &= Me.PivotAxes(1).AxisExpression & "|"
+                            _MDX &= Me.PivotAxes(1).NoDimensionPropertiesString & "|"
                             _MDX &= "ON AXIS(1)|"
                         End If
 
@@ -208,7 +208,7 @@ Namespace Olap.Data
 
                         If Me.PivotAxes.Count > 0 Then
                             ' THE COLUMN AXIS IS KEPT AS IT IS, USING ITS FULL AXIS EXPRESSION.
-                            _MDX &= Me.PivotAxes(0).AxisExpression & "|"
+                            _MDX &= Me.PivotAxes(0).NoDimensionPropertiesString & "|"
                             _MDX &= "ON AXIS(0)|"
                         End If
 
@@ -218,7 +218,7 @@ Namespace Olap.Data
                             ' ON AN EXISTING ROW AXIS THE VIEW'S ROW SETTING DECIDES NON EMPTY.
                             ' MYNONEMPTYONROW IS USED ONLY WHEN THE NEW SET BECOMES THE FIRST ROW
                             ' AXIS.
-                            If Me.NonEmptyOnRows Then
+                            If Me.IsNonEmptyDefinedOnRow Then
                                 _MDX &= "NON EMPTY|"
                             End If
 
@@ -232,7 +232,7 @@ Namespace Olap.Data
                                 _MDX &= "}|"
                                 _MDX &= ",|"
                                 _MDX &= "{|"
-                                _MDX &= Me.PivotAxes(1).SetExpression & "|"
+                                _MDX &= Me.PivotAxes(1).NoDimensionPropertiesString & "|"
                                 _MDX &= "}|"
                                 _MDX &= ")|"
 
@@ -240,7 +240,7 @@ Namespace Olap.Data
                                 _MDX &= "CrossJoin|"
                                 _MDX &= "(|"
                                 _MDX &= "{|"
-                                _MDX &= Me.PivotAxes(1).SetExpression & "|"
+                                _MDX &= Me.PivotAxes(1).NoDimensionPropertiesString & "|"
                                 _MDX &= "}|"
                                 _MDX &= ",|"
                                 _MDX &= "{|"
@@ -266,7 +266,7 @@ Namespace Olap.Data
                                     _SetAxis1 = String.Empty
                                     _SetAxis1 &= "Extract|"
                                     _SetAxis1 &= "(|"
-                                    _SetAxis1 &= Me.PivotAxes(1).SetExpression & "|"
+                                    _SetAxis1 &= Me.PivotAxes(1).NoDimensionPropertiesString & "|"
                                     _SetAxis1 &= ",|"
                                     _SetAxis1 &= Me.PivotAxes(1).PivotHierarchies(_Index).UniqueName & "|"
                                     _SetAxis1 &= ")|"
@@ -308,7 +308,7 @@ Namespace Olap.Data
                             End If
 
                             ' DIMENSION PROPERTIES
-                            _PropertySet &= Me.PivotAxes(1).GetDimensionProperties(True)
+                            _PropertySet &= Me.PivotAxes(1).DimensionPropertiesString(True)
                             ' THE PROPERTIES COME FROM THE EXISTING ROW AXIS. THE CLAUSE IS
                             ' WRITTEN ONLY WHEN THAT AXIS RETURNS ANY.
                             If _PropertySet <> "" Then

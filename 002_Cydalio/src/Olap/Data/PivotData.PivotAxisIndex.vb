@@ -29,16 +29,16 @@ Namespace Olap.Data
                         ' Create the Extract (SELECT & ON AXIS)
                         ' *******************************
                         MDX &= "SELECT|"
-                        If NonEmptyColumns Then
+                        If IsNonEmptyDefinedOnColumn Then
                             MDX &= "NON EMPTY|"
                         End If
                         If PivotAxes.Count > 0 Then
                             MDX &= "Extract|"
                             MDX &= "(|"
-                            MDX &= PivotAxes(0).CrossJoinMdx & "|"
+                            MDX &= PivotAxes(0).NoDimensionPropertiesString & "|"
                             ' Only the extracted axis contributes member properties. Axis 1 adds
                             ' none here.
-                            PropertySet &= PivotAxes(0).GetPropertyMdx(True)
+                            PropertySet &= PivotAxes(0).DimensionPropertiesString(True)
                             MDX &= ",|"
                             HeirarchyList = ""
                             ' Comma-joined without spaces, e.g. two names "A" and "B" give "A,B".
@@ -60,7 +60,7 @@ Namespace Olap.Data
                         ' The other axis is emitted as its plain set, not the cross join.
                         If PivotAxes.Count > 1 Then
                             MDX &= ",|"
-                            MDX &= PivotAxes(1).SetMdx & "|"
+                            MDX &= PivotAxes(1).NoDimensionPropertiesString & "|"
                             MDX &= "ON AXIS(1)|"
                         End If
 
@@ -86,20 +86,20 @@ Namespace Olap.Data
                         MDX &= "SELECT|"
                         ' Axis 0 is read without a count check, so Rows needs at least one pivot
                         ' axis.
-                        MDX &= PivotAxes(0).SetMdx & "|"
+                        MDX &= PivotAxes(0).NoDimensionPropertiesString & "|"
                         ' No trailing separator here. The comma below supplies the break when a
                         ' second axis follows.
                         MDX &= "ON AXIS(0)"
                         If PivotAxes.Count > 1 Then
                             MDX &= ",|"
                             ' NON EMPTY applies only to the extracted row axis.
-                            If NonEmptyRows Then
+                            If IsNonEmptyDefinedOnRow Then
                                 MDX &= "NON EMPTY|"
                             End If
                             MDX &= "Extract|"
                             MDX &= "(|"
-                            MDX &= PivotAxes(1).CrossJoinMdx & "|"
-                            PropertySet &= PivotAxes(1).GetPropertyMdx(True)
+                            MDX &= PivotAxes(1).NoDimensionPropertiesString & "|"
+                            PropertySet &= PivotAxes(1).DimensionPropertiesString(True)
                             MDX &= ",|"
                             HeirarchyList = ""
                             For Ndx = 0 To MyHeirarchies.Count - 1

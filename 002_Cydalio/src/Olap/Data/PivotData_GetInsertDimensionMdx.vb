@@ -197,7 +197,7 @@ Partial Public Class PivotData
 
                         ' MyProperties is still empty here, so only axis 0 properties are emitted.
                         ' In MDX, DIMENSION PROPERTIES must follow the set and precede ON.
-                        MyProperties = MyProperties & Me.PivotAxes(0).GetDimensionProperties(True)
+                        MyProperties = MyProperties & Me.PivotAxes(0).DimensionPropertiesString(True)
                         If MyProperties <> "" Then
                             MyMdx = MyMdx & "DIMENSION PROPERTIES|"
                             MyMdx = MyMdx & MyProperties & "|"
@@ -222,7 +222,7 @@ Partial Public Class PivotData
                         Else
                             MyMdx = MyMdx & Me.PivotAxes(1).GetAxisMdx()
                             MyProperties = ""
-                            MyProperties = Me.PivotAxes(1).GetDimensionProperties(True)
+                            MyProperties = Me.PivotAxes(1).DimensionPropertiesString(True)
                             If MyProperties <> "" Then
                                 MyMdx = MyMdx & "DIMENSION PROPERTIES|"
                                 MyMdx = MyMdx & MyProperties & "|"
@@ -256,7 +256,7 @@ Partial Public Class PivotData
                         Else
                             MyMdx = MyMdx & Me.PivotAxes(0).GetAxisMdx()
                             MyProperties = ""
-                            MyProperties = Me.PivotAxes(0).GetDimensionProperties(True)
+                            MyProperties = Me.PivotAxes(0).DimensionPropertiesString(True)
                             If MyProperties <> "" Then
                                 MyMdx = MyMdx & "DIMENSION PROPERTIES|"
                                 MyMdx = MyMdx & MyProperties & "|"
@@ -393,7 +393,7 @@ Partial Public Class PivotData
 
                         ' The row axis properties are appended to whatever MyProperties holds at
                         ' this point. They follow the set, before ON AXIS(1).
-                        MyProperties = MyProperties & Me.PivotAxes(1).GetDimensionProperties(True)
+                        MyProperties = MyProperties & Me.PivotAxes(1).DimensionPropertiesString(True)
                         If MyProperties <> "" Then
                             MyMdx = MyMdx & "DIMENSION PROPERTIES|"
                             MyMdx = MyMdx & MyProperties & "|"
