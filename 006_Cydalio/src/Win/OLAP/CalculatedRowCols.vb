@@ -21,7 +21,7 @@ Public Class CalculatedRowCols
 
     Public Function CheckingExistingItem(ByVal MyCategory As CalculatedRowCol) As Boolean
         If Count <= 0 Then Return False
-        For Each item In Me
+        For Each item As CalculatedRowCol In Me
             If item.Index = MyCategory.Index AndAlso item.PivotShowMode = MyCategory.PivotShowMode Then
                 Return True
             End If
@@ -31,7 +31,7 @@ Public Class CalculatedRowCols
 
     Public Function CheckingExistingItem(ByVal MyPivotShowMode As PivotShowMode) As Boolean
         If Count <= 0 Then Return False
-        For Each item In Me
+        For Each item As CalculatedRowCol In Me
             If item.PivotShowMode = MyPivotShowMode Then
                 Return True
             End If
@@ -44,7 +44,7 @@ Public Class CalculatedRowCols
     ''' </summary>
     Public Function CheckingExistingIteminRow(ByVal MyIndex As Integer) As Boolean
         If Count <= 0 Then Return False
-        For Each item In Me
+        For Each item As CalculatedRowCol In Me
             If item.Index = MyIndex Then
                 Return True
             End If
@@ -101,7 +101,7 @@ Public Class CalculatedRowCols
             ' they are not cloned.
             Dim MyCalculatedRowCols As New CalculatedRowCols
             If Count <= 0 Then Return MyCalculatedRowCols
-            For Each item In Me
+            For Each item As CalculatedRowCol In Me
                 If item.PivotShowMode = MyPivotShowMode Then
                     MyCalculatedRowCols.Add(item)
                 End If
@@ -116,7 +116,7 @@ Public Class CalculatedRowCols
             ' -1 marks an empty list; for indexes 3, 1 and 5 this returns 1.
             If Count <= 0 Then Return -1
             MyMinIndex = MyBase.Item(0).Index
-            For Each item In Me
+            For Each item As CalculatedRowCol In Me
                 If item.Index < MyMinIndex Then
                     MyMinIndex = item.Index
                 End If
@@ -131,7 +131,7 @@ Public Class CalculatedRowCols
             ' -1 marks an empty list; for indexes 3, 1 and 5 this returns 5.
             If Count <= 0 Then Return -1
             MyMaxIndex = MyBase.Item(0).Index
-            For Each item In Me
+            For Each item As CalculatedRowCol In Me
                 If item.Index > MyMaxIndex Then
                     MyMaxIndex = item.Index
                 End If
@@ -143,7 +143,7 @@ Public Class CalculatedRowCols
     Public Function Clone() As CalculatedRowCols
         Dim MyCalculatedRowCols As New CalculatedRowCols
         If Count <= 0 Then Return MyCalculatedRowCols
-        For Each item In Me
+        For Each item As CalculatedRowCol In Me
             ' Only the first entry for each display mode is copied; later entries with the same
             ' mode are left out.
             If Not MyCalculatedRowCols.CheckingExistingItem(item.PivotShowMode) Then
@@ -156,7 +156,7 @@ Public Class CalculatedRowCols
     Public Function Clone(ByVal MyPivotShowMode As PivotShowMode) As CalculatedRowCols
         Dim MyCalculatedRowCols As New CalculatedRowCols
         If Count <= 0 Then Return MyCalculatedRowCols
-        For Each item In Me
+        For Each item As CalculatedRowCol In Me
             ' Copies every entry except those of the given display mode.
             If item.PivotShowMode <> MyPivotShowMode Then
                 MyCalculatedRowCols.Add(item.Clone)
