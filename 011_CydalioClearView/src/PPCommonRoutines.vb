@@ -2,10 +2,10 @@ Imports Cydalio.Solutions
 Imports Cydalio.Win.OLAP.Source
 
 ''' <summary>
-''' Routines the program's forms share: their ribbon style, the main window, and the sheet layouts
-''' that new reports and dashboards start from.
+''' Routines the program's forms share: their ribbon style and the sheet layouts that new reports
+''' and dashboards start from; the main window is found in PPCommonRoutines.PowerPanel.
 ''' </summary>
-Module PPCommonRoutines
+Partial Module PPCommonRoutines
 
     ''' <summary>
     ''' The form style of a colour scheme: the 2007 and 2010 Office blue, silver and black.
@@ -20,16 +20,6 @@ Module PPCommonRoutines
             Case 5 : Return C1.Win.C1Ribbon.VisualStyle.Office2010Black
         End Select
         Return C1.Win.C1Ribbon.VisualStyle.Custom
-    End Function
-
-    ''' <summary>
-    ''' The main window: the first open form that implements IPowerPanel, or Nothing.
-    ''' </summary>
-    Friend Function GetIPowerPanel() As IPowerPanel
-        For Each MyForm As Form In Application.OpenForms
-            If TypeOf MyForm Is IPowerPanel Then Return CType(MyForm, IPowerPanel)
-        Next
-        Return Nothing
     End Function
 
     ''' <summary>

@@ -83,7 +83,7 @@ Partial Public Class SegmentationTableSource : Inherits C1.Win.C1FlexGrid.C1Flex
 
             ' Floor is needed because "/" divides as floating point; 27 / 26 gives prefix index 1
             ' ("A").
-            Dim I As Integer = CInt(Math.Floor(MyIndex / 26))
+            Dim I As Integer = CInt(System.Math.Floor(MyIndex / 26))
 
             If I <= 26 Then
                 Dim z As Integer = MyIndex Mod 26

@@ -212,7 +212,7 @@ Public Class FormSelectUserGroup
 
         For Each myUserGroup In CType(Me.PowerPanelsRepository.UserGroups, List(Of UserGroup))
 
-            myListItem = Me.lvSelectDataSource.Items.Add(myUserGroup.Name)
+            myListItem = Me.lvSelectDataSource.Items.Add(myUserGroup.ObjectName)
             ' Refers to the second image of the list passed to the constructor.
             myListItem.ImageIndex = 1
             ' The Tag carries the group itself. UserGroup and the Accept checks read it back from
