@@ -119,7 +119,7 @@ Partial Public Class CVMember
                         xml.Append("<SearchConditions>")
                         For Each condition In conditions
                             conditionXml = String.Empty
-                            conditionXml = condition.XML
+                            conditionXml = condition.GetXML
                             ' A condition with empty XML is skipped, but the wrapper is still
                             ' written. A set whose conditions are all empty gives an empty
                             ' <SearchConditions></SearchConditions>.
@@ -163,7 +163,7 @@ Partial Public Class CVMember
                                 xml.Append("<SearchConditions>")
                                 For Each childCondition In childConditions
                                     childConditionXml = String.Empty
-                                    childConditionXml = childCondition.XML
+                                    childConditionXml = childCondition.GetXML
                                     If Not String.IsNullOrEmpty(childConditionXml) Then
                                         xml.Append(childConditionXml)
                                     End If

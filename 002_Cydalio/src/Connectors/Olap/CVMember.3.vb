@@ -119,7 +119,7 @@ Namespace Connectors.Olap
                                     ' With UseGenerate, Generate returns each member of the
                                     ' running set together with its children. Without it, only
                                     ' ".CHILDREN" is appended to the set text.
-                                    If th.UseGenerate Then
+                                    If th.IsGenerate Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -148,7 +148,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & ")"
                                     End If
                                 Case MemberOption.PrevMember
-                                    If th.UseGenerate Then
+                                    If th.IsGenerate Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -159,7 +159,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".PrevMember"
                                     End If
                                 Case MemberOption.NextMember
-                                    If th.UseGenerate Then
+                                    If th.IsGenerate Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -170,7 +170,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".NextMember"
                                     End If
                                 Case MemberOption.FirstChild
-                                    If th.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If th.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -181,7 +181,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".FirstChild"
                                     End If
                                 Case MemberOption.FirstSibling
-                                    If th.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If th.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -192,7 +192,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".FirstSibling"
                                     End If
                                 Case MemberOption.LastChild
-                                    If th.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If th.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"
@@ -203,7 +203,7 @@ Namespace Connectors.Olap
                                         temp_mdx = temp_mdx & parentMdx & ".LastChild"
                                     End If
                                 Case MemberOption.LastSibling
-                                    If th.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If th.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         temp_mdx = temp_mdx & "Generate (|"
                                         temp_mdx = temp_mdx & "{" & parentMdx & "},|"
                                         temp_mdx = temp_mdx & "{" & MyMember.Hierarchy.ToString & ".CurrentMember,|"

@@ -85,7 +85,7 @@ Namespace Connectors.Olap
                                     ' (|", "{S},|", "{H.CurrentMember,|",
                                     ' "H.CurrentMember.CHILDREN|", "}|" and ")". Without it, the
                                     ' result is simply S with ".CHILDREN" appended.
-                                    If myParent.UseGenerate Then
+                                    If myParent.IsGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -97,7 +97,7 @@ Namespace Connectors.Olap
                                     End If
 
                                 Case MemberOption.Previous
-                                    If myParent.UseGenerate Then
+                                    If myParent.IsGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -109,7 +109,7 @@ Namespace Connectors.Olap
                                     End If
 
                                 Case MemberOption.Next
-                                    If myParent.UseGenerate Then
+                                    If myParent.IsGenerate Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -123,7 +123,7 @@ Namespace Connectors.Olap
                                 Case MemberOption.FirstChild
                                     ' MyMember is never Nothing here, because of the early return
                                     ' at the top of the function.
-                                    If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If myParent.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -135,7 +135,7 @@ Namespace Connectors.Olap
                                     End If
 
                                 Case MemberOption.FirstSibling
-                                    If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If myParent.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -147,7 +147,7 @@ Namespace Connectors.Olap
                                     End If
 
                                 Case MemberOption.LastChild
-                                    If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If myParent.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")
@@ -159,7 +159,7 @@ Namespace Connectors.Olap
                                     End If
 
                                 Case MemberOption.LastSibling
-                                    If myParent.UseGenerate AndAlso MyMember IsNot Nothing Then
+                                    If myParent.IsGenerate AndAlso MyMember IsNot Nothing Then
                                         myFinalValue = myFinalValue.AppendString("Generate (|")
                                         myFinalValue = myFinalValue.AppendString("{", myStriped, "},|")
                                         myFinalValue = myFinalValue.AppendString("{", MyMember.UniqueName, ".CurrentMember,|")

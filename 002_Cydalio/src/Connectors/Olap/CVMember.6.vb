@@ -25,7 +25,7 @@ Namespace Connectors.Olap
                 Return String.Empty
             End If
 
-            If Parents Is Nothing Then
+            If GetParents() Is Nothing Then
                 'Initialize the basic XML for a single member
                 oSb = New Text.StringBuilder("<CVMember>")
                 ' Owner holds the runtime type name of the argument, so a subclass of Level writes
@@ -49,7 +49,7 @@ Namespace Connectors.Olap
                     Case Global.Cydalio.Olap.Data.MemberOption.Member
                         If Hierarchy IsNot Nothing Then
                             oHierarchyPart = String.Empty
-                            oHierarchyPart = Hierarchy.XMLString
+                            oHierarchyPart = GetXMLString(Hierarchy)
                             If Not String.IsNullOrEmpty(oHierarchyPart) Then
                                 oSb.Append(oHierarchyPart)
                             End If
@@ -69,7 +69,7 @@ Namespace Connectors.Olap
                                 'Concatenate each search condition
                                 For Each oSearchCondition In oSearchConditions
                                     oSearchPart = String.Empty
-                                    oSearchPart = oSearchCondition.XMLString
+                                    oSearchPart = oSearchCondition.GetXML()
                                     ' Conditions that produce no XML are left out, so the element
                                     ' may still end up empty.
                                     If Not String.IsNullOrEmpty(oSearchPart) Then
@@ -87,7 +87,7 @@ Namespace Connectors.Olap
                 Return oSb.ToString
             End If
 
-            If Parents IsNot Nothing Then
+            If GetParents() IsNot Nothing Then
                 'Initialize the basic XML for the member and its parents
                 oSb = New Text.StringBuilder("<CVMembers>")
                 oParents = GetParents()
@@ -119,7 +119,7 @@ Namespace Connectors.Olap
                         Case Global.Cydalio.Olap.Data.MemberOption.Member
                             If Hierarchy IsNot Nothing Then
                                 oHierarchyPart = String.Empty
-                                oHierarchyPart = Hierarchy.XMLString
+                                oHierarchyPart = GetXMLString(Hierarchy)
                                 If Not String.IsNullOrEmpty(oHierarchyPart) Then
                                     oSb.Append(oHierarchyPart)
                                 End If
@@ -135,7 +135,7 @@ Namespace Connectors.Olap
                                     'Concatenate each search condition
                                     For Each oSearchCondition In oSearchConditions
                                         oSearchPart = String.Empty
-                                        oSearchPart = oSearchCondition.XMLString
+                                        oSearchPart = oSearchCondition.GetXML()
                                         If Not String.IsNullOrEmpty(oSearchPart) Then
                                             oSb.Append(oSearchPart)
                                         End If

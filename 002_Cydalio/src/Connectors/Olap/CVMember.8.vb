@@ -72,7 +72,7 @@ Namespace Connectors.Olap
                                 content.AppendLine("<SearchConditions>")
                                 For Each searchCondition In sc
                                     condition = String.Empty
-                                    condition = searchCondition
+                                    condition = searchCondition.GetXML()
                                     isValid = Not condition = String.Empty
                                     If isValid Then
                                         content.AppendLine(condition)
@@ -157,7 +157,7 @@ Namespace Connectors.Olap
                             content.AppendLine("<SearchConditions>")
                             For Each searchCondition In sc
                                 condition = String.Empty
-                                condition = searchCondition
+                                condition = searchCondition.GetXML()
                                 isValid = Not condition = String.Empty
                                 If isValid Then
                                     content.AppendLine(condition)
@@ -222,7 +222,7 @@ Namespace Connectors.Olap
                                     content.AppendLine("<SearchConditions>")
                                     For Each searchCondition In s
                                         condition = String.Empty
-                                        condition = CType(searchCondition, String)
+                                        condition = searchCondition.GetXML()
                                         isValid = Not condition = String.Empty
                                         If isValid Then
                                             content.AppendLine(condition)

@@ -24,8 +24,8 @@ Partial Public Class LevelSearch
 
             _TopCount = 0
             For _SearchCondition = 0 To SearchConditions.Count - 1
-                If SearchConditions(_SearchCondition).TopCount > 0 AndAlso SearchConditions(_SearchCondition).TopCount > _TopCount Then
-                    _TopCount = SearchConditions(_SearchCondition).TopCount
+                If SearchConditions(_SearchCondition).MaxCount > 0 AndAlso SearchConditions(_SearchCondition).MaxCount > _TopCount Then
+                    _TopCount = SearchConditions(_SearchCondition).MaxCount
                 End If
             Next
 
@@ -78,14 +78,14 @@ Partial Public Class LevelSearch
                         Case SearchConditionTypeEnum.EqualTo
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "="
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName & "="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.BeginsWith
                             _SearchMdx &= "Left" & vbNewLine
                             _SearchMdx &= "(" & vbNewLine
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName
                             _SearchMdx &= ", " & vbNewLine
                             _SearchMdx &= Len(SearchConditions(_SearchCondition).SearchValue).ToString & vbNewLine
                             _SearchMdx &= ")" & vbNewLine
@@ -96,7 +96,7 @@ Partial Public Class LevelSearch
                             _SearchMdx &= "(" & vbNewLine
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName
                             _SearchMdx &= ", " & vbNewLine
                             _SearchMdx &= Len(SearchConditions(_SearchCondition).SearchValue).ToString & vbNewLine
                             _SearchMdx &= ")" & vbNewLine
@@ -106,7 +106,7 @@ Partial Public Class LevelSearch
                             _SearchMdx &= "InStr" & vbNewLine & "(" & vbNewLine
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName
                             _SearchMdx &= ", " & vbNewLine
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """" & vbNewLine
                             _SearchMdx &= ")" & vbNewLine
@@ -114,32 +114,32 @@ Partial Public Class LevelSearch
                         Case SearchConditionTypeEnum.LessThan
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "<"
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName & "<"
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.LessThanOrEqualTo
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & "<="
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName & "<="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.GreaterThan
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & ">"
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName & ">"
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                         Case SearchConditionTypeEnum.GreaterThanOrEqualTo
                             _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                             _SearchMdx &= ".CurrentMember."
-                            _SearchMdx &= SearchConditions(_SearchCondition).SearchProperty & ">="
+                            _SearchMdx &= SearchConditions(_SearchCondition).PropertyName & ">="
                             _SearchMdx &= """" & EscapeMdxString(SearchConditions(_SearchCondition).SearchValue) & """"
                     End Select
                 End If
 
                 'member property conditions
-                If SearchConditions(_SearchCondition).SearchMemberProperties AndAlso SearchConditions(_SearchCondition).HasMemberProperties Then
+                If SearchConditions(_SearchCondition).IncludesMemberProperties AndAlso SearchConditions(_SearchCondition).IncludesMemberProperties Then
                     _HasPropertyConditions = True
 
-                    For _ConditionProperty = 0 To SearchConditions(_SearchCondition).MemberPropertySearchConditions.Count - 1
-                        CurrentProp = SearchConditions(_SearchCondition).MemberPropertySearchConditions(_ConditionProperty)
+                    For _ConditionProperty = 0 To SearchConditions(_SearchCondition).MemberPropertyConditions.Count - 1
+                        CurrentProp = SearchConditions(_SearchCondition).MemberPropertyConditions(_ConditionProperty)
 
                         Select Case CurrentProp.SearchSelectionTypeSortOrder
                             Case SearchOperatorTypeEnum.None
@@ -159,7 +159,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= "="
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
@@ -169,7 +169,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= ","
                                 _SearchMdx &= Len(CurrentProp.SearchValue).ToString & vbNewLine
@@ -182,7 +182,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= ","
                                 _SearchMdx &= Len(CurrentProp.SearchValue).ToString & vbNewLine
@@ -195,7 +195,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= ","
                                 _SearchMdx &= """" & EscapeMdxString(Trim(CurrentProp.SearchValue)) & """" & vbNewLine
@@ -205,7 +205,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= "<"
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
@@ -213,7 +213,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= "<="
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
@@ -221,7 +221,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= ">"
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine
@@ -229,7 +229,7 @@ Partial Public Class LevelSearch
                                 _SearchMdx &= myStartLevel.Hierarchy.UniqueName
                                 _SearchMdx &= ".CurrentMember.Properties"
                                 _SearchMdx &= "("
-                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.PropertyName) & """"
+                                _SearchMdx &= """" & EscapeMdxString(CurrentProp.MemberPropertyName) & """"
                                 _SearchMdx &= ")"
                                 _SearchMdx &= ">="
                                 _SearchMdx &= """" & EscapeMdxString(CurrentProp.SearchValue) & """" & vbNewLine

@@ -80,7 +80,7 @@ Partial Public Class LevelSearch
                             j &= myStartMember.Dimension.Name
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName & "="
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """"
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """"
 
                         Case SearchConditionTypeEnum.StartsWith
                             j &= "Left" & vbCrLf
@@ -89,10 +89,10 @@ Partial Public Class LevelSearch
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName
                             j &= ", " & vbCrLf
-                            j &= Len(SearchConditions(i).MyValue).ToString & vbCrLf
+                            j &= Len(SearchConditions(i).SearchValue).ToString & vbCrLf
                             j &= ")" & vbCrLf
                             j &= "=" & vbCrLf
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """" & vbCrLf
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """" & vbCrLf
 
                         Case SearchConditionTypeEnum.EndsWith
                             j &= "Right" & vbCrLf
@@ -101,10 +101,10 @@ Partial Public Class LevelSearch
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName
                             j &= ", " & vbCrLf
-                            j &= Len(SearchConditions(i).MyValue).ToString & vbCrLf
+                            j &= Len(SearchConditions(i).SearchValue).ToString & vbCrLf
                             j &= ")" & vbCrLf
                             j &= "=" & vbCrLf
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """" & vbCrLf
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """" & vbCrLf
 
                         Case SearchConditionTypeEnum.Like
                             j &= "InStr" & vbCrLf & "(" & vbCrLf
@@ -112,7 +112,7 @@ Partial Public Class LevelSearch
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName
                             j &= ", " & vbCrLf
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """" & vbCrLf
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """" & vbCrLf
                             j &= ")" & vbCrLf
                             j &= "> 0" & vbCrLf
 
@@ -120,19 +120,19 @@ Partial Public Class LevelSearch
                             j &= myStartMember.Dimension.Name
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName & "<"
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """"
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """"
 
                         Case SearchConditionTypeEnum.LessThanOrEqual
                             j &= myStartMember.Dimension.Name
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName & "<="
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """"
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """"
 
                         Case SearchConditionTypeEnum.GreaterThan
                             j &= myStartMember.Dimension.Name
                             j &= ".CurrentMember."
                             j &= SearchConditions(i).PropertyName & ">"
-                            j &= """" & Replace(SearchConditions(i).MyValue, """", """""") & """"
+                            j &= """" & Replace(SearchConditions(i).SearchValue, """", """""") & """"
 
                     End Select
                 End If
@@ -162,10 +162,10 @@ Partial Public Class LevelSearch
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= "="
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                             Case SearchConditionTypeEnum.StartsWith
                                 j &= "Left" & vbCrLf
@@ -173,13 +173,13 @@ Partial Public Class LevelSearch
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= ","
-                                j &= Len(oMember.MyValue).ToString & vbCrLf
+                                j &= Len(oMember.SearchValue).ToString & vbCrLf
                                 j &= ")" & vbCrLf
                                 j &= "=" & vbCrLf
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                             Case SearchConditionTypeEnum.EndsWith
                                 j &= "Right" & vbCrLf
@@ -187,13 +187,13 @@ Partial Public Class LevelSearch
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= ","
-                                j &= Len(oMember.MyValue).ToString & vbCrLf
+                                j &= Len(oMember.SearchValue).ToString & vbCrLf
                                 j &= ")" & vbCrLf
                                 j &= "=" & vbCrLf
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                             Case SearchConditionTypeEnum.Like
                                 j &= "InStr" & vbCrLf
@@ -201,10 +201,10 @@ Partial Public Class LevelSearch
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= ","
-                                j &= """" & Replace(oMember.MyValue.Trim(), """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue.Trim(), """", """""") & """" & vbCrLf
                                 j &= ")" & vbCrLf
                                 j &= "> 0" & vbCrLf
 
@@ -212,28 +212,28 @@ Partial Public Class LevelSearch
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= "<"
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                             Case SearchConditionTypeEnum.LessThanOrEqual
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= "<="
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                             Case SearchConditionTypeEnum.GreaterThan
                                 j &= myStartMember.Dimension.Name
                                 j &= ".CurrentMember.Properties"
                                 j &= "("
-                                j &= """" & oMember.PropertyName & """"
+                                j &= """" & oMember.MemberPropertyName & """"
                                 j &= ")"
                                 j &= ">"
-                                j &= """" & Replace(oMember.MyValue, """", """""") & """" & vbCrLf
+                                j &= """" & Replace(oMember.SearchValue, """", """""") & """" & vbCrLf
 
                         End Select
                     Next

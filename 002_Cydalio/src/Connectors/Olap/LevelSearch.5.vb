@@ -41,8 +41,8 @@ Namespace Connectors.Olap
                 '**** How many conditions do we HAVE?
                 MyTopCount = 0
                 For Each MySearchCondition As SearchCondition In CType(MySearchConditions, List(Of SearchCondition))
-                    If MySearchCondition.TopCount > 0 AndAlso MySearchCondition.TopCount > MyTopCount Then
-                        MyTopCount = MySearchCondition.TopCount
+                    If MySearchCondition.MaxCount > 0 AndAlso MySearchCondition.MaxCount > MyTopCount Then
+                        MyTopCount = MySearchCondition.MaxCount
                     End If
                 Next
                 '** If nothing is specificed just cap the top count at a ridiculously high number
@@ -57,7 +57,7 @@ Namespace Connectors.Olap
                 ' This starts true and stays true only when every condition is Unlimited. In that
                 ' case no Filter is opened and the base set is taken as it stands.
                 IncludeAll = True
-                Select Case CType(CType(MySearchConditions, List(Of SearchCondition)).Item(0).Type, SearchConditionTypeEnum)
+                Select Case CType(CType(MySearchConditions, List(Of SearchCondition)).Item(0).ConditionType, SearchConditionTypeEnum)
                     Case SearchConditionTypeEnum.First, SearchConditionTypeEnum.Last
                         MatchStringSearch = True
                     Case Else
@@ -67,7 +67,7 @@ Namespace Connectors.Olap
                 '**** Check for 'Unlimited' option
                 '** An include for all is an OR for ALL conditions
                 For Each MySearchCondition As SearchCondition In CType(MySearchConditions, List(Of SearchCondition))
-                    If MySearchCondition.Type <> SearchConditionTypeEnum.Unlimited Then
+                    If MySearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then
                         IncludeAll = False
                         Exit For
                     End If
@@ -84,7 +84,7 @@ Namespace Connectors.Olap
                 If MatchStringSearch Then
                     ' Last takes members from the end with Tail. First, the only other type
                     ' reaching here, uses Head.
-                    If CType(CType(MySearchConditions, List(Of SearchCondition)).Item(0).Type, SearchConditionTypeEnum) = SearchConditionTypeEnum.Last Then
+                    If CType(CType(MySearchConditions, List(Of SearchCondition)).Item(0).ConditionType, SearchConditionTypeEnum) = SearchConditionTypeEnum.Last Then
                         MdxStatement = MdxStatement & "Tail" & vbCrLf
                         MdxStatement = MdxStatement & "(" & vbCrLf
                     Else
@@ -104,8 +104,8 @@ Namespace Connectors.Olap
                 ' condition; a list that is Nothing and an empty list are treated alike.
                 If MatchStringSearch Then
                     FilterItems = False
-                    If CType(MySearchConditions, List(Of SearchCondition)).Item(0).MemberPropertySearchConditions IsNot Nothing Then
-                        If CType(MySearchConditions, List(Of SearchCondition)).Item(0).MemberPropertySearchConditions.Count > 0 Then
+                    If CType(MySearchConditions, List(Of SearchCondition)).Item(0).MemberPropertyConditions IsNot Nothing Then
+                        If CType(MySearchConditions, List(Of SearchCondition)).Item(0).MemberPropertyConditions.Count > 0 Then
                             FilterItems = True
                         End If
                     End If
@@ -134,10 +134,10 @@ Namespace Connectors.Olap
 
                     ' Unlimited conditions add neither a combinator nor an expression. Only their
                     ' member property conditions further down can add text.
-                    If MySearchCondition.Type <> SearchConditionTypeEnum.Unlimited Then
+                    If MySearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then
                         ' The combinator is written before the condition's group, so the first
                         ' condition is expected to carry First, which writes nothing.
-                        Select Case CType(MySearchCondition.Combinator, SearchOperatorTypeEnum)
+                        Select Case CType(MySearchCondition.OperatorType, SearchOperatorTypeEnum)
                             Case SearchOperatorTypeEnum.First
                             Case SearchOperatorTypeEnum.And
                                 MdxStatement = MdxStatement & "AND" & vbCrLf
@@ -155,16 +155,16 @@ Namespace Connectors.Olap
                             '** Are there member property conditions to evaluate
                             '** If so then gather string pieces for each of them
 
-                            If MySearchCondition.Type <> SearchConditionTypeEnum.Unlimited _
-                                AndAlso MySearchCondition.MemberPropertySearchConditions IsNot Nothing Then
+                            If MySearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited _
+                                AndAlso MySearchCondition.MemberPropertyConditions IsNot Nothing Then
 
                                 Dim MySearchStringFilterStatement As String
                                 MySearchStringFilterStatement = String.Empty
 
                                 '**** Iterate Member Property Search Conditions and add each discrete set of conditions
-                                For Each MyMemberPropertySearchCondition As MemberPropertySearchCondition In MySearchCondition.MemberPropertySearchConditions
+                                For Each MyMemberPropertySearchCondition As MemberPropertySearchCondition In MySearchCondition.MemberPropertyConditions
                                     '** Build search criteria
-                                    Select Case CType(MyMemberPropertySearchCondition.Combinator, SearchOperatorTypeEnum)
+                                    Select Case CType(MyMemberPropertySearchCondition.OperatorType, SearchOperatorTypeEnum)
                                         Case SearchOperatorTypeEnum.First
                                         Case SearchOperatorTypeEnum.And
                                             MySearchStringFilterStatement = MySearchStringFilterStatement & "AND" & vbCrLf
@@ -179,7 +179,7 @@ Namespace Connectors.Olap
                                     '** The current member of the recurring dimension is filtered on its properties
                                     '** eg. "[All 0000 to 0023].Currentmember.Properties("Time Hierarchy")="Break Fast"
 
-                                    Select Case CType(MyMemberPropertySearchCondition.Operator, MemberPropertySearchOperators)
+                                    Select Case CType(MyMemberPropertySearchCondition.ConditionType, MemberPropertySearchOperators)
                                         Case MemberPropertySearchOperators.Equal
                                             MySearchStringFilterStatement = MySearchStringFilterStatement & GetRecurringDimensionSet(MyStartHierarchy) & ".CurrentMember.Properties" & "(" & """" & GetLevelKey(MyMemberPropertySearchCondition) & """" & ")" & "=" & """" & EscapeMdxString(GetLevelValue(MyMemberPropertySearchCondition)) & """" & vbCrLf
                                         Case MemberPropertySearchOperators.Before
@@ -227,7 +227,7 @@ Namespace Connectors.Olap
                         Else
 
                             MdxStatement = MdxStatement & vbCrLf & "(" & vbCrLf
-                            Select Case CType(MySearchCondition.Type, SearchConditionTypeEnum)
+                            Select Case CType(MySearchCondition.ConditionType, SearchConditionTypeEnum)
                                 Case SearchConditionTypeEnum.Equal
                                     ' The level key goes in as raw MDX after CurrentMember., while
                                     ' member property keys below are quoted inside Properties().
@@ -276,7 +276,7 @@ Namespace Connectors.Olap
                     '**** Each condition might have member properties to filter as well
                     '**** Add filter onto MDX if members carry condition
                     '******************************************************************************
-                    If MySearchCondition.MemberPropertySearchConditions IsNot Nothing AndAlso Not MatchStringSearch Then
+                    If MySearchCondition.MemberPropertyConditions IsNot Nothing AndAlso Not MatchStringSearch Then
 
                         ' This is set for any non-Nothing list, even an empty one, and never in a
                         ' match string search. It is one of the gates for adding DIMENSION
@@ -284,9 +284,9 @@ Namespace Connectors.Olap
                         FoundCustomConditions = True
 
                         '**** Iterate Member Property Search Conditions and join each condition to the previous one
-                        For Each MyMemberPropertySearchCondition As MemberPropertySearchCondition In MySearchCondition.MemberPropertySearchConditions
+                        For Each MyMemberPropertySearchCondition As MemberPropertySearchCondition In MySearchCondition.MemberPropertyConditions
                             '** Build search criteria
-                            Select Case CType(MyMemberPropertySearchCondition.Combinator, SearchOperatorTypeEnum)
+                            Select Case CType(MyMemberPropertySearchCondition.OperatorType, SearchOperatorTypeEnum)
                                 Case SearchOperatorTypeEnum.First
                                     MdxStatement = MdxStatement & "AND" & vbCrLf
                                 Case SearchOperatorTypeEnum.And
@@ -302,7 +302,7 @@ Namespace Connectors.Olap
                             '** The current member of the recurring dimension is filtered on its properties
                             '** eg. "[All 0000 to 0023].Currentmember.Properties("Time Hierarchy")="Break Fast"
 
-                            Select Case CType(MyMemberPropertySearchCondition.Operator, MemberPropertySearchOperators)
+                            Select Case CType(MyMemberPropertySearchCondition.ConditionType, MemberPropertySearchOperators)
                                 Case MemberPropertySearchOperators.Equal
                                     MdxStatement = MdxStatement & GetRecurringDimensionSet(MyStartHierarchy) & ".CurrentMember.Properties" & "(" & """" & GetLevelKey(MyMemberPropertySearchCondition) & """" & ")" & "=" & """" & EscapeMdxString(GetLevelValue(MyMemberPropertySearchCondition)) & """" & vbCrLf
                                 Case MemberPropertySearchOperators.Before
@@ -344,7 +344,7 @@ Namespace Connectors.Olap
                         Exit For
                     End If
 
-                    If MySearchCondition.Type <> SearchConditionTypeEnum.Unlimited Then
+                    If MySearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then
                         MdxStatement = MdxStatement & vbCrLf & ")" & vbCrLf
                     End If
                 Next

@@ -13,7 +13,7 @@ Namespace Connectors.Olap
                 If SearchCount = 0 Then SearchCount = 2147483646
                 Dim AllUnlimited As Boolean = True
                 'ham-handed process for detecting first sc bein last
-                Dim SelectType As Integer = CType(MySearchConditions, List(Of SearchCondition))(0).SearchConditionType
+                Dim SelectType As Integer = CType(MySearchConditions, List(Of SearchCondition))(0).ConditionType
                 Dim HeadSelect As Boolean
                 Select Case SelectType
                     Case SearchConditionTypeEnum.First, SearchConditionTypeEnum.Last
@@ -22,14 +22,14 @@ Namespace Connectors.Olap
                         HeadSelect = False
                 End Select
                 For Each TempSearchCondition As SearchCondition In CType(MySearchConditions, List(Of SearchCondition))
-                    If TempSearchCondition.SearchConditionType <> SearchConditionTypeEnum.Unlimited Then
+                    If TempSearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then
                         AllUnlimited = False
                         Exit For
                     End If
                 Next
                 Dim CurrentMemberText As String = ConnectorShared.ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                 If HeadSelect Then
-                    If CType(MySearchConditions, List(Of SearchCondition))(0).SearchConditionType = SearchConditionTypeEnum.Last Then
+                    If CType(MySearchConditions, List(Of SearchCondition))(0).ConditionType = SearchConditionTypeEnum.Last Then
                         TempMdx &= "Tail" & vbCrLf
                         TempMdx &= "(" & vbCrLf
                     Else
@@ -43,7 +43,7 @@ Namespace Connectors.Olap
                 Dim NoExplicitScPresent As Boolean = True
                 If HeadSelect Then
                     NoExplicitScPresent = False
-                    If CType(MySearchConditions, List(Of SearchCondition))(0).IsPropertySearch AndAlso CType(MySearchConditions, List(Of SearchCondition))(0).HasSearchProperties AndAlso CType(MySearchConditions, List(Of SearchCondition))(0).SearchProperties.Count > 0 Then NoExplicitScPresent = True
+                    If CType(MySearchConditions, List(Of SearchCondition))(0).IncludesMemberProperties AndAlso CType(MySearchConditions, List(Of SearchCondition))(0).IncludesMemberProperties AndAlso CType(MySearchConditions, List(Of SearchCondition))(0).MemberPropertyConditions.Count > 0 Then NoExplicitScPresent = True
                 End If
                 If NoExplicitScPresent AndAlso Not AllUnlimited Then
                     TempMdx &= "Filter" & vbCrLf & "(" & vbCrLf
@@ -58,8 +58,8 @@ Namespace Connectors.Olap
 
                 TempMdx &= "," & vbCrLf
                 For Each SearchCondition As SearchCondition In CType(MySearchConditions, List(Of SearchCondition))
-                    If SearchCondition.SearchConditionType <> SearchConditionTypeEnum.Unlimited Then
-                        Select Case SearchCondition.CombinationType
+                    If SearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then
+                        Select Case SearchCondition.OperatorType
                             Case SearchCombinationTypeEnum.[Nothing]
                             Case SearchCombinationTypeEnum.And_
                                 TempMdx &= "AND" & vbCrLf
@@ -71,10 +71,10 @@ Namespace Connectors.Olap
                                 TempMdx &= "OR NOT" & vbCrLf
                         End Select
                         If HeadSelect Then
-                            If SearchCondition.IsPropertySearch AndAlso SearchCondition.HasSearchProperties Then
+                            If SearchCondition.IncludesMemberProperties AndAlso SearchCondition.IncludesMemberProperties Then
                                 Dim DimMdx As String = String.Empty
-                                For Each DimProp As MemberPropertySearchCondition In SearchCondition.SearchProperties
-                                    Select Case DimProp.CombinationType
+                                For Each DimProp As MemberPropertySearchCondition In SearchCondition.MemberPropertyConditions
+                                    Select Case DimProp.OperatorType
                                         Case SearchCombinationTypeEnum.[Nothing]
                                         Case SearchCombinationTypeEnum.And_
                                             DimMdx &= "AND" & vbCrLf
@@ -85,7 +85,7 @@ Namespace Connectors.Olap
                                         Case SearchCombinationTypeEnum.OrNot
                                             DimMdx &= "OR NOT" & vbCrLf
                                     End Select
-                                    Select Case DimProp.SearchConditionType
+                                    Select Case DimProp.ConditionType
                                         Case SearchConditionTypeEnum.EqualTo
                                             DimMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                             DimMdx &= ".CurrentMember.Properties"
@@ -169,18 +169,18 @@ Namespace Connectors.Olap
 
                         TempMdx &= vbCrLf & "(" & vbCrLf
 
-                        Select Case SearchCondition.SearchConditionType
+                        Select Case SearchCondition.ConditionType
                             Case SearchConditionTypeEnum.EqualTo
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty & "="
+                                TempMdx &= SearchCondition.PropertyName & "="
                                 TempMdx &= """" & Replace(SearchCondition.SearchString, """", """""") & """"
                             Case SearchConditionTypeEnum.BeginsWith
                                 TempMdx &= "Left" & vbCrLf
                                 TempMdx &= "(" & vbCrLf
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty
+                                TempMdx &= SearchCondition.PropertyName
                                 TempMdx &= ", " & vbCrLf
                                 TempMdx &= SearchCondition.SearchString.Length.ToString() & vbCrLf
                                 TempMdx &= ")" & vbCrLf
@@ -191,7 +191,7 @@ Namespace Connectors.Olap
                                 TempMdx &= "(" & vbCrLf
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty
+                                TempMdx &= SearchCondition.PropertyName
                                 TempMdx &= ", " & vbCrLf
                                 TempMdx &= SearchCondition.SearchString.Length.ToString() & vbCrLf
                                 TempMdx &= ")" & vbCrLf
@@ -201,7 +201,7 @@ Namespace Connectors.Olap
                                 TempMdx &= "InStr" & vbCrLf & "(" & vbCrLf
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty
+                                TempMdx &= SearchCondition.PropertyName
                                 TempMdx &= ", " & vbCrLf
                                 TempMdx &= """" & Replace(SearchCondition.SearchString, """", """""") & """" & vbCrLf
                                 TempMdx &= ")" & vbCrLf
@@ -209,24 +209,24 @@ Namespace Connectors.Olap
                             Case SearchConditionTypeEnum.LessThan
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty & "<"
+                                TempMdx &= SearchCondition.PropertyName & "<"
                                 TempMdx &= """" & Replace(SearchCondition.SearchString, """", """""") & """"
                             Case SearchConditionTypeEnum.LessThanOrEqual
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty & "<="
+                                TempMdx &= SearchCondition.PropertyName & "<="
                                 TempMdx &= """" & Replace(SearchCondition.SearchString, """", """""") & """"
                             Case SearchConditionTypeEnum.GreaterThan
                                 TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                 TempMdx &= ".CurrentMember."
-                                TempMdx &= SearchCondition.SearchProperty & ">"
+                                TempMdx &= SearchCondition.PropertyName & ">"
                                 TempMdx &= """" & Replace(SearchCondition.SearchString, """", """""") & """"
                         End Select
                     End If
-                    If SearchCondition.IsPropertySearch AndAlso SearchCondition.HasSearchProperties AndAlso Not HeadSelect Then
+                    If SearchCondition.IncludesMemberProperties AndAlso SearchCondition.IncludesMemberProperties AndAlso Not HeadSelect Then
                         HasNonFilters = True
-                        For Each TempProp As MemberPropertySearchCondition In SearchCondition.SearchProperties
-                            Select Case TempProp.CombinationType
+                        For Each TempProp As MemberPropertySearchCondition In SearchCondition.MemberPropertyConditions
+                            Select Case TempProp.OperatorType
                                 Case SearchCombinationTypeEnum.[Nothing]
                                     TempMdx &= "AND" & vbCrLf
                                 Case SearchCombinationTypeEnum.And_
@@ -238,7 +238,7 @@ Namespace Connectors.Olap
                                 Case SearchCombinationTypeEnum.OrNot
                                     TempMdx &= "OR NOT" & vbCrLf
                             End Select
-                            Select Case TempProp.SearchConditionType
+                            Select Case TempProp.ConditionType
                                 Case SearchConditionTypeEnum.EqualTo
                                     TempMdx &= ConvertDimNameMdxSafe(TranslateLevelNameToSystemName(MyStartLevel))
                                     TempMdx &= ".CurrentMember.Properties"
@@ -313,7 +313,7 @@ Namespace Connectors.Olap
                         Next
                     End If
                     If HeadSelect Then Exit For
-                    If SearchCondition.SearchConditionType <> SearchConditionTypeEnum.Unlimited Then TempMdx &= vbCrLf & ")" & vbCrLf
+                    If SearchCondition.ConditionType <> SearchConditionTypeEnum.Unlimited Then TempMdx &= vbCrLf & ")" & vbCrLf
                 Next
 
                 If NoExplicitScPresent AndAlso Not AllUnlimited Then TempMdx &= ")" & vbCrLf

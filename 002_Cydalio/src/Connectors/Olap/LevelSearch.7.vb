@@ -43,7 +43,7 @@ Partial Public Class LevelSearch
                 ' Filter wrapper is opened or closed.
                 existPointer = True
                 For Each sc As SearchCondition In CType(MySearchConditions, List(Of SearchCondition))
-                    If sc.SearchConditionType = SearchConditionTypeEnum.Unlimited Then
+                    If sc.ConditionType = SearchConditionTypeEnum.Unlimited Then
                         Continue For
                     Else
                         existPointer = False
@@ -56,7 +56,7 @@ Partial Public Class LevelSearch
                 ' An empty list throws on index 0, and the Catch then returns an empty string.
                 ' Only the first condition picks the function: First gives Head, Last gives Tail,
                 ' and any other type gives TopCount.
-                Select Case CType(MySearchConditions, List(Of SearchCondition))(0).SearchConditionType
+                Select Case CType(MySearchConditions, List(Of SearchCondition))(0).ConditionType
                     Case SearchConditionTypeEnum.First, SearchConditionTypeEnum.Last
                         hasEqualCondition = True
                 End Select
@@ -64,7 +64,7 @@ Partial Public Class LevelSearch
                 Dim startMem As String = MyStartMember.LevelIdentifier
 
                 If hasEqualCondition Then
-                    If CType(MySearchConditions, List(Of SearchCondition))(0).SearchConditionType = SearchConditionTypeEnum.Last Then
+                    If CType(MySearchConditions, List(Of SearchCondition))(0).ConditionType = SearchConditionTypeEnum.Last Then
                         myMdx += "Tail" & vbNewLine
                         myMdx += "(" & vbNewLine
                     Else
@@ -116,10 +116,10 @@ Partial Public Class LevelSearch
                     ' Unlimited conditions add no operator and no parentheses of their own.
                     ' Outside Head or Tail mode, their property conditions are still appended
                     ' below.
-                    If Not sc.SearchConditionType = SearchConditionTypeEnum.Unlimited Then
+                    If Not sc.ConditionType = SearchConditionTypeEnum.Unlimited Then
                         ' A First operator adds nothing, so the first condition starts the
                         ' expression without a leading operator.
-                        Select Case sc.SearchOperator
+                        Select Case sc.OperatorType
                             Case Is = SearchOperatorTypeEnum.First
                             Case Is = SearchOperatorTypeEnum.And
                                 myMdx += "AND" & vbNewLine
@@ -139,7 +139,7 @@ Partial Public Class LevelSearch
                                 CType(sc, MemberSearchConditionBase).MemberPropertySearchConditions IsNot Nothing Then
                                 Dim expr As String = String.Empty
                                 For Each lstMem In CType(sc, MemberSearchConditionBase).MemberPropertySearchConditions
-                                    Select Case lstMem.SearchOperator
+                                    Select Case lstMem.OperatorType
                                         Case Is = SearchOperatorTypeEnum.First
                                         Case Is = SearchOperatorTypeEnum.And
                                             expr += "AND" & vbNewLine
@@ -150,7 +150,7 @@ Partial Public Class LevelSearch
                                         Case Is = SearchOperatorTypeEnum.OrNot
                                             expr += "OR NOT" & vbNewLine
                                     End Select
-                                    Select Case lstMem.SearchConditionType
+                                    Select Case lstMem.ConditionType
                                         Case SearchConditionTypeEnum.Equal
                                             expr += MyStartMember.LevelIdentifier
                                             expr += ".CurrentMember.Properties"
@@ -249,7 +249,7 @@ Partial Public Class LevelSearch
                             ' Each condition gets its own parentheses, closed after its property
                             ' conditions, so AND and OR join whole conditions.
                             myMdx += vbNewLine & "(" & vbNewLine
-                            Select Case sc.SearchConditionType
+                            Select Case sc.ConditionType
                                 Case SearchConditionTypeEnum.Equal
 
                                     ' PropertieName is placed after .CurrentMember. without
@@ -325,7 +325,7 @@ Partial Public Class LevelSearch
                         CType(sc, MemberSearchConditionBase).MemberPropertySearchConditions IsNot Nothing AndAlso Not hasEqualCondition Then
                         hasPropertyConditions = True
                         For Each lstMem In CType(sc, MemberSearchConditionBase).MemberPropertySearchConditions
-                            Select Case lstMem.SearchOperator
+                            Select Case lstMem.OperatorType
                                 Case Is = SearchOperatorTypeEnum.First
                                     myMdx += "AND" & vbNewLine
                                 Case Is = SearchOperatorTypeEnum.And
@@ -337,7 +337,7 @@ Partial Public Class LevelSearch
                                 Case Is = SearchOperatorTypeEnum.OrNot
                                     myMdx += "OR NOT" & vbNewLine
                             End Select
-                            Select Case lstMem.SearchConditionType
+                            Select Case lstMem.ConditionType
                                 Case SearchConditionTypeEnum.Equal
                                     myMdx += MyStartMember.LevelIdentifier
                                     myMdx += ".CurrentMember.Properties"
@@ -419,7 +419,7 @@ Partial Public Class LevelSearch
                         Next
                     End If
                     If hasEqualCondition Then Exit For
-                    If Not sc.SearchConditionType = SearchConditionTypeEnum.Unlimited Then
+                    If Not sc.ConditionType = SearchConditionTypeEnum.Unlimited Then
                         ' This closes the parenthesis opened for the condition. The Unlimited test
                         ' here must match the one that opened it.
                         myMdx += vbNewLine + ")" & vbNewLine

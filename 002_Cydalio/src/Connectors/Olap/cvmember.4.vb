@@ -68,10 +68,10 @@ Partial Public Class CVMember
 
             ' MemberFilter takes priority over Condition, and only one of them is ever applied. If
             ' the one used returns nothing, the unfiltered ALLMEMBERS set is kept.
-            If Not MemberFilter Is Nothing AndAlso sTemp <> "" Then
-                sCons = MemberFilter.ApplyTo(sTemp)
-            ElseIf Not Condition Is Nothing AndAlso Condition.GetType() Is GetType(SearchConditions) Then
-                cons = CType(Condition, SearchConditions)
+            If Not Me.SearchConditions Is Nothing AndAlso sTemp <> "" Then
+                sCons = Me.SearchConditions.ApplyTo(sTemp)
+            ElseIf Not Me.SearchConditions Is Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions) Then
+                cons = CType(Me.SearchConditions, SearchConditions)
                 sCons = cons.ApplyTo(sTemp, False)
             End If
 
@@ -116,7 +116,7 @@ Partial Public Class CVMember
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionChildren
                                 'Set unique name:
-                                If parentMember.Grouped Then
+                                If parentMember.IsGenerate Then
                                     ' The "|" markers are part of the emitted text. Every branch
                                     ' inserts them at the same places, so keep them in step when
                                     ' editing any one branch.
@@ -160,7 +160,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionPrevMember
-                                If parentMember.Grouped Then
+                                If parentMember.IsGenerate Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -172,7 +172,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionNextMember
-                                If parentMember.Grouped Then
+                                If parentMember.IsGenerate Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -184,7 +184,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionFirstChild
-                                If parentMember.Grouped AndAlso Not MyMember Is Nothing Then
+                                If parentMember.IsGenerate AndAlso Not MyMember Is Nothing Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -196,7 +196,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionFirstSibling
-                                If parentMember.Grouped AndAlso Not MyMember Is Nothing Then
+                                If parentMember.IsGenerate AndAlso Not MyMember Is Nothing Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -208,7 +208,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionLastChild
-                                If parentMember.Grouped AndAlso Not MyMember Is Nothing Then
+                                If parentMember.IsGenerate AndAlso Not MyMember Is Nothing Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -220,7 +220,7 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionLastSibling
-                                If parentMember.Grouped AndAlso Not MyMember Is Nothing Then
+                                If parentMember.IsGenerate AndAlso Not MyMember Is Nothing Then
                                     sTemp = sTemp & "Generate (|"
                                     sTemp = sTemp & "{" & currentmember & "},|"
                                     sTemp = sTemp & "{" & MyMember.Hierarchy.UniqueName & ".CurrentMember,|"
@@ -232,12 +232,12 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionFilter
-                                lContinue = Not parentMember.MemberFilter Is Nothing
+                                lContinue = Not parentMember.SearchConditions Is Nothing
                                 If lContinue Then
                                     ' The filter receives the text built so far. An empty result
                                     ' leaves this step empty rather than passing the unfiltered
                                     ' text through.
-                                    sAscendants = parentMember.MemberFilter.ApplyTo(currentmember)
+                                    sAscendants = parentMember.SearchConditions.ApplyTo(currentmember)
                                     lContinue = Not String.IsNullOrEmpty(sAscendants)
                                     If lContinue Then
                                         sTemp = sAscendants
@@ -245,9 +245,9 @@ Partial Public Class CVMember
                                 End If
 
                             Case Cydalio.Olap.Data.MemberOption.MemberOptionCustomSubset
-                                lContinue = Not parentMember.Condition Is Nothing AndAlso parentMember.Condition.GetType() Is GetType(SearchConditions)
+                                lContinue = Not parentMember.SearchConditions Is Nothing AndAlso parentMember.SearchConditions.GetType() Is GetType(SearchConditions)
                                 If lContinue Then
-                                    cons1 = CType(parentMember.Condition, SearchConditions)
+                                    cons1 = CType(parentMember.SearchConditions, SearchConditions)
                                     ' The search condition wraps the whole chain built so far. If
                                     ' it returns nothing, this step is left empty.
                                     currentmemberparents = cons1.ApplyTo(currentmember, False)
@@ -356,10 +356,10 @@ Partial Public Class CVMember
                             sTemp = sTemp & ")"
 
                         Case Cydalio.Olap.Data.MemberOption.MemberOptionFilter
-                            lContinue = Not MemberFilter Is Nothing
+                            lContinue = Not Me.SearchConditions Is Nothing
                             If lContinue Then
                                 currentmemberchildren = ""
-                                currentmemberchildren = MemberFilter.ApplyTo(sTemp)
+                                currentmemberchildren = Me.SearchConditions.ApplyTo(sTemp)
                                 lContinue = currentmemberchildren <> ""
                                 If lContinue Then
                                     sTemp = currentmemberchildren
@@ -367,9 +367,9 @@ Partial Public Class CVMember
                             End If
 
                         Case Cydalio.Olap.Data.MemberOption.MemberOptionCustomSubset
-                            lContinue = Not Condition Is Nothing AndAlso Condition.GetType() Is GetType(SearchConditions)
+                            lContinue = Not Me.SearchConditions Is Nothing AndAlso Me.SearchConditions.GetType() Is GetType(SearchConditions)
                             If lContinue Then
-                                cons2 = CType(Condition, SearchConditions)
+                                cons2 = CType(Me.SearchConditions, SearchConditions)
                                 ' The condition wraps the whole parent chain. An empty result
                                 ' makes the method return an empty string.
                                 condition = cons2.ApplyTo(sParentMember, False)
