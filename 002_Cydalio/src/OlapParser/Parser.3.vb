@@ -177,7 +177,7 @@ Partial Public Class Parser
             'Single Member CalculatedMember, CalculatedSet, NamedSet
             If MySwitch Then MyMember.WithExpression = MyFunction
 
-            MyNonFlattenedHierarchy.ParserFunctions.Add(MyMember)
+            MyNonFlattenedHierarchy.ParserMembers.Add(MyMember)
         Next
 
         If mvarParserHierarchies Is Nothing Then Exit Sub

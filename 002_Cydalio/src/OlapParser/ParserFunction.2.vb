@@ -32,14 +32,14 @@ Partial Public Class ParserFunction
 
         ' Calculated members are only added when the first parameter names a measure; WithMembers
         ' alone is ignored.
-        If Parameters Is Nothing Then Exit Sub
-        If Parameters.Count <= 0 Then Exit Sub
-        MyParameter = Parameters(0)
+        If FunctionParameters Is Nothing Then Exit Sub
+        If FunctionParameters.Count <= 0 Then Exit Sub
+        MyParameter = FunctionParameters(0)
         If MyParameter Is Nothing Then Exit Sub
         If String.IsNullOrEmpty(MyParameter.ValueExpression) Then Exit Sub
 
         MyWithString = String.Empty
-        MyWithString = MyParameter.WithMembers
+        MyWithString = MyParameter.MembersExpression
         If String.IsNullOrEmpty(MyWithString) Then Exit Sub
 
         MyWithArray = New Cydalio.Common.Strings.StringCollection
@@ -68,7 +68,7 @@ Partial Public Class ParserFunction
         If MyWithArray.Count > 0 Then
             For I = 0 To MyWithArray.Count - 1
                 ' Names that are not calculated members of the cube are skipped.
-                MyMeasure = MyCube.CalculatedMembers(MyWithArray.Item(I))
+                MyMeasure = MyCube.LocalCalculatedMemberFromUniqueName(MyWithArray.Item(I))
                 If MyMeasure IsNot Nothing Then
                     If mvarWithExpression <> "" Then
                         mvarWithExpression = mvarWithExpression & "|"
@@ -100,8 +100,8 @@ Partial Public Class ParserFunction
         mvarWithExpression = ""
         MyUserMeasure = ""
         MyParameter = Nothing
-        If Parameters.Count > 0 Then
-            MyParameter = Parameters(0)
+        If FunctionParameters.Count > 0 Then
+            MyParameter = FunctionParameters(0)
         End If
 
         If MyParameter IsNot Nothing AndAlso MyParameter.ValueExpression IsNot Nothing Then
@@ -121,7 +121,7 @@ Partial Public Class ParserFunction
         If MyLevels IsNot Nothing AndAlso MyLevels.Count > 0 Then
             ' Im cubes wird nach allen Messungen gesucht.
             For Each MyLevel In MyLevels
-                MyMeasureGroups = MyLevel.MeasureGroups
+                MyMeasureGroups = MyLevel.UserMeasureGroups
                 If MyMeasureGroups IsNot Nothing AndAlso MyMeasureGroups.Count > 0 Then
                     For Each MyMeasureGroup In MyMeasureGroups
                         If MyMeasureGroup.Measures(False) IsNot Nothing AndAlso MyMeasureGroup.Measures(False).Count > 0 Then

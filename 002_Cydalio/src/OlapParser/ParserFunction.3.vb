@@ -45,7 +45,7 @@ Partial Public Class ParserFunction
                             ' Case-insensitive substring test on the calculated expression, so any
                             ' text in CalculatedFlag that contains a sibling's unique name counts
                             ' as a reference to it.
-                            If UCase(MyMeasure.CalculatedFlag).Contains(UCase(MyNewMeasure.UniqueName)) Then
+                            If UCase(MyMeasure.Expression).Contains(UCase(MyNewMeasure.UniqueName)) Then
                                 MyStrings.Add(MyNewMeasure.UniqueName)
                             End If
                         End If
@@ -91,7 +91,7 @@ Partial Public Class ParserFunction
                     For Each MyMeasure In MyMeasureGroup.Measures(False)
                         ' Only calculated measures qualify; a regular measure with the same name
                         ' is not declared.
-                        ExtractFlag = String.Equals(MyMeasure.UniqueName, MyUniqueName) AndAlso MyMeasure.CalculatedFlag <> ""
+                        ExtractFlag = String.Equals(MyMeasure.UniqueName, MyUniqueName) AndAlso MyMeasure.Expression <> ""
                         If ExtractFlag = True Then
                             mvarParserMeasures.Add(MyMeasure)
                         End If

@@ -80,7 +80,7 @@ Partial Public Class ParserFunction
                                                     ' integer, for example "2.5" gives 2. Text that does
                                                     ' not parse throws, and so does a value outside the
                                                     ' Integer range.
-                                                    MyParameter.Connector = CInt(MyKeyValueNode.InnerText)
+                                                    MyParameter.Connector = CType(CInt(MyKeyValueNode.InnerText), Cydalio.Connectors.Olap.CVFunctionConnector)
                                                 End If
                                             Case "Expression"
                                                 If Not String.IsNullOrEmpty(MyKeyValueNode.InnerText) Then
@@ -93,7 +93,7 @@ Partial Public Class ParserFunction
                                             Case "Operator"
                                                 If Not String.IsNullOrEmpty(MyKeyValueNode.InnerText) Then
                                                     ' CShort throws on values outside -32768 to 32767.
-                                                    MyParameter.[Operator] = CShort(MyKeyValueNode.InnerText)
+                                                    MyParameter.[Operator] = CType(CShort(MyKeyValueNode.InnerText), Cydalio.Connectors.Olap.CVFunctionOperator)
                                                 End If
                                             Case "ValueNumeric"
                                                 If Not String.IsNullOrEmpty(MyKeyValueNode.InnerText) Then
@@ -144,7 +144,7 @@ Partial Public Class ParserFunction
                                 If MyInnerFunction IsNot Nothing Then
                                     MyPivotMember.Tag = MyInnerFunction
                                 End If
-                                MyPivotFunction.Add(MyPivotMember)
+                                MyPivotFunction.Tag = MyPivotMember
                             End If
                         End If
                     End If
@@ -158,7 +158,7 @@ Partial Public Class ParserFunction
                             MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
-                                MyPivotFunction.Add(MyPivotMember)
+                                MyPivotFunction.Tag = MyPivotMember
                             End If
                         End If
                     End If
@@ -182,7 +182,7 @@ Partial Public Class ParserFunction
                                         MyPivotMember.Tag = MyLevel
                                     End If
                                 End If
-                                MyPivotFunction.Add(MyPivotMember)
+                                MyPivotFunction.Tag = MyPivotMember
                             End If
                         End If
                     End If
@@ -206,7 +206,7 @@ Partial Public Class ParserFunction
                                         MyPivotMember.Tag = New PivotLevel(MyLevel, MyPivotAxisIndex)
                                     End If
                                 End If
-                                MyPivotFunction.Add(MyPivotMember)
+                                MyPivotFunction.Tag = MyPivotMember
                             End If
                         End If
                     End If
@@ -220,7 +220,7 @@ Partial Public Class ParserFunction
                             MyMember = MyCube.MemberFromUniqueName(MyUniqueNameNode.InnerText)
                             If MyMember IsNot Nothing Then
                                 MyPivotMember = New PivotMember(MyMember.UniqueName, MyMember.Caption, MyPivotAxisIndex, MyMember.Level)
-                                MyPivotFunction.Add(MyPivotMember)
+                                MyPivotFunction.Tag = MyPivotMember
                             End If
                         End If
                     End If

@@ -17,19 +17,19 @@ Namespace OlapParser
             Dim xml As New StringBuilder("<InnerFunction>")
 
             ' CStr on a Boolean writes "True" or "False".
-            xml.Append(Replace("<IsLocal><![CDATA[XXX]]></IsLocal>", "XXX", CStr(IsLocal)))
-            xml.Append(Replace("<IsSort><![CDATA[XXX]]></IsSort>", "XXX", CStr(IsSort)))
-            xml.Append(Replace("<ItemName><![CDATA[XXX]]></ItemName>", "XXX", ItemName))
-            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", Name))
-            xml.Append(Replace("<StandardOrder><![CDATA[XXX]]></StandardOrder>", "XXX", CStr(StandardOrder)))
-            xml.Append(Replace("<Expression><![CDATA[XXX]]></Expression>", "XXX", Expression))
+            xml.Append(Replace("<IsLocal><![CDATA[XXX]]></IsLocal>", "XXX", CStr(FunctionIsLocal)))
+            xml.Append(Replace("<IsSort><![CDATA[XXX]]></IsSort>", "XXX", CStr(FunctionIsSort)))
+            xml.Append(Replace("<ItemName><![CDATA[XXX]]></ItemName>", "XXX", FunctionItemName))
+            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", FunctionName))
+            xml.Append(Replace("<StandardOrder><![CDATA[XXX]]></StandardOrder>", "XXX", CStr(FunctionStandardOrder)))
+            xml.Append(Replace("<Expression><![CDATA[XXX]]></Expression>", "XXX", FunctionExpression))
 
             ' Once Tag is set, the <Tag> element is always written. It stays empty if Name matches
             ' no case below or the type checks fail.
             If Tag IsNot Nothing Then
                 xml.Append("<Tag>")
 
-                Select Case Name
+                Select Case FunctionName
                     ' Top and bottom drill-downs can carry a nested function on the member's own
                     ' Tag, which the other drill-downs never write.
                     Case "DrilldownMemberTop", "DrilldownMemberTopWithFilter", "DrilldownMemberBottom", "DrilldownMemberBottomWithFilter"
@@ -114,8 +114,8 @@ Namespace OlapParser
                         If Tag.GetType Is GetType(PivotMember) Then
                             Dim pivotmember As PivotMember = CType(Tag, PivotMember)
                             xml.Append("<PivotMember>")
-                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.Name))
-                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Name))
+                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.UniqueName))
+                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Caption))
                             xml.Append(Replace("<UniqueName><![CDATA[XXX]]></UniqueName>", "XXX", pivotmember.UniqueName))
                             xml.Append(Replace("<Level><![CDATA[XXX]]></Level>", "XXX", pivotmember.Level.UniqueName))
                             xml.Append("</PivotMember>")
@@ -128,11 +128,11 @@ Namespace OlapParser
 
             ' A missing or empty parameter list leaves out the <Parameters> element entirely
             ' instead of writing an empty one.
-            If Parameters IsNot Nothing AndAlso Parameters.Count > 0 Then
+            If FunctionParameters IsNot Nothing AndAlso FunctionParameters.Count > 0 Then
                 xml.Append("<Parameters>")
 
                 ' Filter conditions are written in the order the list holds them.
-                For Each param As ParserFunctionParameter In Parameters
+                For Each param As ParserFunctionParameter In FunctionParameters
                     xml.Append("<Parameter>")
                     xml.Append(Replace("<Connector><![CDATA[XXX]]></Connector>", "XXX", CStr(param.Connector)))
                     xml.Append(Replace("<Expression><![CDATA[XXX]]></Expression>", "XXX", param.Expression))

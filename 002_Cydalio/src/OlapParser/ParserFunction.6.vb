@@ -9,7 +9,7 @@ Partial Public Class ParserFunction
 #Region "Mdx function"
     'Renvoi une partie du code Mdx
     Public Function GetFunctionMdx(ByVal MyMdx As String) As String
-        ' Returns MyMdx wrapped in the MDX for OpPrevedereFonction, with every token ending in
+        ' Returns MyMdx wrapped in the MDX for FunctionName, with every token ending in
         ' "|"; keep that separator when adding pieces. Example: "TopCount" with Value "10" and
         ' Expression "[Measures].[Sales]" gives "TopCount|(|" & MyMdx & ",|10,
         ' |[Measures].[Sales]|)|".
@@ -19,17 +19,17 @@ Partial Public Class ParserFunction
         ' UCase makes this prefix test ignore case, while the Select Case below compares names
         ' exactly. The IsolateMember case returns its own string, so for it this "Filter" prefix
         ' only reaches the output when that case falls through.
-        If UCase(OpPrevedereFonction) = UCase("Remove") OrElse UCase(OpPrevedereFonction) = UCase("IsolateMember") Then
+        If UCase(FunctionName) = UCase("Remove") OrElse UCase(FunctionName) = UCase("IsolateMember") Then
             ReturnString &= "Filter|(|"
         Else
-            ReturnString = ReturnString & OpPrevedereFonction & "|(|"
+            ReturnString = ReturnString & FunctionName & "|(|"
         End If
         ReturnString &= MyMdx
 
         ' The member-based cases below build a whole new fragment and ignore ReturnString. When
-        ' FunctionMember is Nothing or not exactly a PivotMember, they skip their Return and fall
+        ' Tag is Nothing or not exactly a PivotMember, they skip their Return and fall
         ' through to the closing ")|". The result is then the function name wrapped around MyMdx.
-        Select Case OpPrevedereFonction
+        Select Case FunctionName
 
             Case "DrilldownMemberFilterExcept", "DrilldownMemberFilterExceptWithFilter"
                 Dim ParentMember As PivotMember
@@ -39,15 +39,15 @@ Partial Public Class ParserFunction
 
                 ' GetType() Is GetType(...) is an exact type test, so a class derived from
                 ' PivotMember does not pass it. The same holds for every such check on
-                ' FunctionMember and LinkedObject below.
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                ' Tag and LinkedObject below.
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     DrilldownString = String.Empty
                     FilterString = String.Empty
                     ExceptString = "EXCEPT|"
 
                     'Verifier s'il y a un filtre d'inclus.
-                    If OpPrevedereFonction.Contains("DrilldownMemberFilterExceptWithFilter") Then
+                    If FunctionName.Contains("DrilldownMemberFilterExceptWithFilter") Then
                         ' The outer Filter removes ParentMember itself, so only its new children
                         ' remain beside the rest of the set.
                         DrilldownString &= "Filter|"
@@ -70,30 +70,30 @@ Partial Public Class ParserFunction
 
                     ' A ParserFunction linked to the member holds the condition for its children.
                     ' Without one, the plain drilldown is returned with no EXCEPT.
-                    If Not ParentMember.LinkedObject Is Nothing AndAlso ParentMember.LinkedObject.GetType() Is GetType(ParserFunction) Then
-                        ChildrenFunction = CType(ParentMember.LinkedObject, ParserFunction)
-                        If ChildrenFunction.ListParameters.Count > 0 Then
+                    If Not ParentMember.Tag Is Nothing AndAlso ParentMember.Tag.GetType() Is GetType(ParserFunction) Then
+                        ChildrenFunction = CType(ParentMember.Tag, ParserFunction)
+                        If ChildrenFunction.FunctionParameters.Count > 0 Then
                             FilterString &= "Filter|(|"
                             FilterString = FilterString & ParentMember.UniqueName & ".CHILDREN|"
                             FilterString &= ", |"
 
                             ' Only the first parameter is read. OperatorNot uses the whole
                             ' NotExpression as the condition, so no operator or value follows it.
-                            If ChildrenFunction.ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorNot Then
-                                FilterString = FilterString & ChildrenFunction.ListParameters(0).NotExpression & vbCrLf
+                            If ChildrenFunction.FunctionParameters(0).Operator = CVFunctionOperator.OperatorNot Then
+                                FilterString = FilterString & ChildrenFunction.FunctionParameters(0).MembersExpression & vbCrLf
                                 FilterString &= "|"
-                            ElseIf ChildrenFunction.ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorOutside Then
+                            ElseIf ChildrenFunction.FunctionParameters(0).Operator = CVFunctionOperator.OperatorOutside Then
                                 OutsideCondition = String.Empty
                                 OutsideCondition &= "(|"
-                                OutsideCondition &= ChildrenFunction.ListParameters(0).Expression
+                                OutsideCondition &= ChildrenFunction.FunctionParameters(0).Expression
                                 OutsideCondition &= " >= "
-                                OutsideCondition = OutsideCondition & ChildrenFunction.ListParameters(0).Value & "|"
+                                OutsideCondition = OutsideCondition & ChildrenFunction.FunctionParameters(0).ValueExpression & "|"
                                 OutsideCondition &= ")|"
                                 OutsideCondition &= " AND |"
                                 OutsideCondition &= "(|"
-                                OutsideCondition &= ChildrenFunction.ListParameters(0).Expression
+                                OutsideCondition &= ChildrenFunction.FunctionParameters(0).Expression
                                 OutsideCondition &= " <= "
-                                OutsideCondition = OutsideCondition & ChildrenFunction.ListParameters(0).Value2 & "|"
+                                OutsideCondition = OutsideCondition & ChildrenFunction.FunctionParameters(0).ValueExpression2 & "|"
                                 OutsideCondition &= ")|"
                                 FilterString &= OutsideCondition
                                 ExceptString &= "(|"
@@ -102,18 +102,18 @@ Partial Public Class ParserFunction
                                 ExceptString = ExceptString & FilterString & "|"
                                 ExceptString &= ")|"
                                 Return ExceptString
-                            ElseIf ChildrenFunction.ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorBetween Then
+                            ElseIf ChildrenFunction.FunctionParameters(0).Operator = CVFunctionOperator.OperatorBetween Then
                                 BetweenCondition = String.Empty
                                 BetweenCondition &= "(|"
-                                BetweenCondition &= ChildrenFunction.ListParameters(0).Expression
+                                BetweenCondition &= ChildrenFunction.FunctionParameters(0).Expression
                                 BetweenCondition &= " <= "
-                                BetweenCondition = BetweenCondition & ChildrenFunction.ListParameters(0).Value & "|"
+                                BetweenCondition = BetweenCondition & ChildrenFunction.FunctionParameters(0).ValueExpression & "|"
                                 BetweenCondition &= ")|"
                                 BetweenCondition &= " OR |"
                                 BetweenCondition &= "(|"
-                                BetweenCondition &= ChildrenFunction.ListParameters(0).Expression
+                                BetweenCondition &= ChildrenFunction.FunctionParameters(0).Expression
                                 BetweenCondition &= " >= "
-                                BetweenCondition = BetweenCondition & ChildrenFunction.ListParameters(0).Value2 & "|"
+                                BetweenCondition = BetweenCondition & ChildrenFunction.FunctionParameters(0).ValueExpression2 & "|"
                                 BetweenCondition &= ")|"
                                 FilterString &= BetweenCondition
                                 ExceptString &= "(|"
@@ -123,7 +123,7 @@ Partial Public Class ParserFunction
                                 ExceptString &= ")|"
                                 Return ExceptString
                             Else
-                                FilterString &= ChildrenFunction.ListParameters(0).Expression
+                                FilterString &= ChildrenFunction.FunctionParameters(0).Expression
                             End If
 
                             ' The comparisons are reversed because this Filter picks the children
@@ -131,7 +131,7 @@ Partial Public Class ParserFunction
                             ' stays in the drilled set. For example, OperatorLess with Value 100
                             ' emits " > 100", which removes children whose expression is above
                             ' 100.
-                            Select Case ChildrenFunction.ListParameters(0).FunctionOperator
+                            Select Case ChildrenFunction.FunctionParameters(0).Operator
                                 Case CVFunctionOperator.OperatorNone
                                     FilterString &= " none "
                                 Case CVFunctionOperator.OperatorLess
@@ -148,14 +148,14 @@ Partial Public Class ParserFunction
                                     FilterString &= " = "
                             End Select
 
-                            If Not (ChildrenFunction.ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorNot) Then
+                            If Not (ChildrenFunction.FunctionParameters(0).Operator = CVFunctionOperator.OperatorNot) Then
                                 FilterString &= "|"
                                 ' An empty Value falls back to ParameterValue.Text. The same rule
                                 ' applies in the Filter, ranking and Head/Tail cases below.
-                                If ChildrenFunction.ListParameters(0).Value = "" Then
-                                    FilterString = FilterString & ChildrenFunction.ListParameters(0).ParameterValue.Text & "|"
+                                If ChildrenFunction.FunctionParameters(0).ValueExpression = "" Then
+                                    FilterString = FilterString & ChildrenFunction.FunctionParameters(0).ValueExpression & "|"
                                 Else
-                                    FilterString = FilterString & ChildrenFunction.ListParameters(0).Value & "|"
+                                    FilterString = FilterString & ChildrenFunction.FunctionParameters(0).ValueExpression & "|"
                                 End If
                             End If
                             FilterString &= ")|"
@@ -177,24 +177,24 @@ Partial Public Class ParserFunction
                 Dim TopString, TopExpression As String
                 Dim TopCount As Integer
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     TopString = String.Empty
                     TopCount = 0
                     TopExpression = String.Empty
 
-                    If Not ParentMember.LinkedObject Is Nothing AndAlso ParentMember.LinkedObject.GetType() Is GetType(ParserFunction) Then
-                        ChildrenFunction = CType(ParentMember.LinkedObject, ParserFunction)
-                        If ChildrenFunction.ListParameters.Count > 0 Then
+                    If Not ParentMember.Tag Is Nothing AndAlso ParentMember.Tag.GetType() Is GetType(ParserFunction) Then
+                        ChildrenFunction = CType(ParentMember.Tag, ParserFunction)
+                        If ChildrenFunction.FunctionParameters.Count > 0 Then
                             ' CInt rounds a fractional Number and throws an OverflowException
                             ' outside the Integer range. A count of 0 or less leaves the count
                             ' argument out below.
-                            TopCount = CInt(ChildrenFunction.ListParameters(0).ParameterValue.Number)
-                            TopExpression = ChildrenFunction.ListParameters(0).Expression
+                            TopCount = CInt(ChildrenFunction.FunctionParameters(0).ValueNumeric)
+                            TopExpression = ChildrenFunction.FunctionParameters(0).Expression
                         End If
                     End If
 
-                    If OpPrevedereFonction.Contains("DrilldownMemberTopWithFilter") Then
+                    If FunctionName.Contains("DrilldownMemberTopWithFilter") Then
                         TopString &= "Filter|"
                         TopString &= "(|"
                         TopString &= "DrilldownMemberTop|(|"
@@ -244,21 +244,21 @@ Partial Public Class ParserFunction
                 Dim BottomString, BottomExpression As String
                 Dim BottomCount As Integer
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     BottomString = String.Empty
                     BottomCount = 0
                     BottomExpression = String.Empty
 
-                    If Not ParentMember.LinkedObject Is Nothing AndAlso ParentMember.LinkedObject.GetType() Is GetType(ParserFunction) Then
-                        ChildrenFunction = CType(ParentMember.LinkedObject, ParserFunction)
-                        If ChildrenFunction.ListParameters.Count > 0 Then
-                            BottomCount = CInt(ChildrenFunction.ListParameters(0).ParameterValue.Number)
-                            BottomExpression = ChildrenFunction.ListParameters(0).Expression
+                    If Not ParentMember.Tag Is Nothing AndAlso ParentMember.Tag.GetType() Is GetType(ParserFunction) Then
+                        ChildrenFunction = CType(ParentMember.Tag, ParserFunction)
+                        If ChildrenFunction.FunctionParameters.Count > 0 Then
+                            BottomCount = CInt(ChildrenFunction.FunctionParameters(0).ValueNumeric)
+                            BottomExpression = ChildrenFunction.FunctionParameters(0).Expression
                         End If
                     End If
 
-                    If OpPrevedereFonction.Contains("DrilldownMemberBottomWithFilter") Then
+                    If FunctionName.Contains("DrilldownMemberBottomWithFilter") Then
                         BottomString &= "Filter|"
                         BottomString &= "(|"
                         BottomString &= "DrilldownMemberBottom|(|"
@@ -298,12 +298,12 @@ Partial Public Class ParserFunction
                 Dim ParentMember As PivotMember
                 Dim MemberString As String
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     MemberString = String.Empty
 
                     'Verifier s'il y a un filtre d'inclus.
-                    If OpPrevedereFonction.Contains("DrilldownMemberWithFilter") Then
+                    If FunctionName.Contains("DrilldownMemberWithFilter") Then
                         MemberString &= "Filter|"
                         MemberString &= "(|"
                         MemberString &= "DrilldownMember|(|"
@@ -330,8 +330,8 @@ Partial Public Class ParserFunction
                 Dim MemberLevel As Level
                 Dim IsRagged As Boolean
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     LevelString = String.Empty
                     LevelName = ParentMember.Level.UniqueName
                     MemberLevel = ParentMember.Level
@@ -340,11 +340,11 @@ Partial Public Class ParserFunction
                     ' its name contains LevelName.
                     IsRagged = True
 
-                    If MemberLevel.Hierarchy.StructureType = HierarchyStructureEnum.RaggedBalanced Then
+                    If MemberLevel.Hierarchy.HierarchyStructure = HierarchyStructureEnum.RaggedBalanced Then
                         ' On a RaggedBalanced hierarchy the member's own level is looked up by its
                         ' unique name. Contains is a plain substring test against the pivot
                         ' level's unique name.
-                        MemberLevel = CType(MemberLevel.Dimension.GetMemberLevel(ParentMember.UniqueName), Level)
+                        MemberLevel = CType(MemberLevel.Cube.GetRaggedLevelfromMemberUniqueName(ParentMember.UniqueName), Level)
                         If Not MemberLevel Is Nothing AndAlso MemberLevel.UniqueName.Contains(LevelName) Then
                             IsRagged = False
                         End If
@@ -361,7 +361,7 @@ Partial Public Class ParserFunction
                         LevelString &= ",|"
                         LevelString = LevelString & "Descendants(" & MemberLevel.Hierarchy.UniqueName & ".CurrentMember," & MemberLevel.UniqueName & ")|"
                         LevelString &= ")|"
-                    ElseIf OpPrevedereFonction.Contains("DrilldownLevelWithFilter") Then
+                    ElseIf FunctionName.Contains("DrilldownLevelWithFilter") Then
                         LevelString &= "Filter(|"
                         LevelString &= "DrilldownLevel|(|"
                         LevelString = LevelString & MyMdx & "|"
@@ -394,11 +394,11 @@ Partial Public Class ParserFunction
                 Dim ParentMember As PivotMember
                 Dim SetString As String
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     SetString = String.Empty
 
-                    If OpPrevedereFonction.Contains("DrilldownSetWithFilter") Then
+                    If FunctionName.Contains("DrilldownSetWithFilter") Then
                         SetString &= "Filter|"
                         SetString &= "(|"
                         SetString &= "DrilldownMember|(|"
@@ -438,20 +438,20 @@ Partial Public Class ParserFunction
                 Dim DescendantString As String
                 Dim DescendantLevel As Level
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     DescendantString = String.Empty
 
                     ' Without a linked Level there is no target level. MyMdx is returned as it is,
                     ' without the function name around it.
-                    If ParentMember.LinkedObject Is Nothing Then
+                    If ParentMember.Tag Is Nothing Then
                         Return MyMdx
                     End If
-                    If Not (ParentMember.LinkedObject.GetType() Is GetType(Level)) Then
+                    If Not (ParentMember.Tag.GetType() Is GetType(Level)) Then
                         Return MyMdx
                     End If
 
-                    DescendantLevel = CType(ParentMember.LinkedObject, Level)
+                    DescendantLevel = CType(ParentMember.Tag, Level)
                     ' Hierarchize puts the added descendants back under ParentMember in hierarchy
                     ' order, instead of after the rest of the set.
                     DescendantString &= "Hierarchize|"
@@ -459,7 +459,7 @@ Partial Public Class ParserFunction
                     DescendantString &= "{|"
 
                     'Verifier s'il y a un filtre d'inclus.
-                    If OpPrevedereFonction.Contains("DescendantMemberWithFilter") Then
+                    If FunctionName.Contains("DescendantMemberWithFilter") Then
                         ' WithFilter uses SELF, adding only the descendants at DescendantLevel.
                         ' The plain form uses SELF_AND_BEFORE, which brings ParentMember and the
                         ' levels between back in. In both forms ParentMember is first filtered out
@@ -494,21 +494,21 @@ Partial Public Class ParserFunction
                 Dim DescendantString As String
                 Dim DescendantLevel As Level
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     DescendantString = String.Empty
 
                     ' Descendants runs on MyMdx narrowed to ParentMember alone, so every other
                     ' member of MyMdx is dropped from the result. SELF gives only the target
                     ' level. SELF_AND_BEFORE also keeps ParentMember and the levels in between.
-                    If ParentMember.LinkedObject Is Nothing OrElse Not (ParentMember.LinkedObject.GetType() Is GetType(Level)) Then
+                    If ParentMember.Tag Is Nothing OrElse Not (ParentMember.Tag.GetType() Is GetType(Level)) Then
                         Return MyMdx
                     End If
 
-                    DescendantLevel = CType(ParentMember.LinkedObject, Level)
+                    DescendantLevel = CType(ParentMember.Tag, Level)
                     DescendantString &= "{|"
 
-                    If OpPrevedereFonction.Contains("DescendantSetWithFilter") Then
+                    If FunctionName.Contains("DescendantSetWithFilter") Then
                         DescendantString &= "Descendants (|"
                         DescendantString &= "Filter|"
                         DescendantString &= "(|"
@@ -537,15 +537,15 @@ Partial Public Class ParserFunction
                 Dim DescendantString As String
                 Dim DescendantLevel As Level
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     DescendantString = String.Empty
 
-                    If ParentMember.LinkedObject Is Nothing OrElse Not (ParentMember.LinkedObject.GetType() Is GetType(Level)) Then
+                    If ParentMember.Tag Is Nothing OrElse Not (ParentMember.Tag.GetType() Is GetType(Level)) Then
                         Return MyMdx
                     End If
 
-                    DescendantLevel = CType(ParentMember.LinkedObject, Level)
+                    DescendantLevel = CType(ParentMember.Tag, Level)
                     ' Generate replaces each member of MyMdx with its descendants at
                     ' DescendantLevel. The WithFilter name builds the same string.
                     DescendantString &= "Generate|"
@@ -564,15 +564,15 @@ Partial Public Class ParserFunction
                 Dim DescendantString As String
                 Dim DescendantLevel As Level
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     DescendantString = String.Empty
 
-                    If ParentMember.LinkedObject Is Nothing OrElse Not (ParentMember.LinkedObject.GetType() Is GetType(Level)) Then
+                    If ParentMember.Tag Is Nothing OrElse Not (ParentMember.Tag.GetType() Is GetType(Level)) Then
                         Return MyMdx
                     End If
 
-                    DescendantLevel = CType(ParentMember.LinkedObject, Level)
+                    DescendantLevel = CType(ParentMember.Tag, Level)
                     ' The same as DescendantLevel, except that SELF_AND_BEFORE also keeps each
                     ' member and the levels between.
                     DescendantString &= "Generate|"
@@ -592,8 +592,8 @@ Partial Public Class ParserFunction
                 Dim UpString, ParentString, MemberName As String
                 Dim LevelCount, LevelIndex As Integer
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     UpString = String.Empty
                     UpString &= "Hierarchize|"
                     UpString &= "(|"
@@ -606,7 +606,7 @@ Partial Public Class ParserFunction
                     ' With no linked object the drill goes up one step. ParentMember, its siblings
                     ' and its parent are filtered out, and the parent is then added back once
                     ' after the Filter.
-                    If ParentMember.LinkedObject Is Nothing Then
+                    If ParentMember.Tag Is Nothing Then
                         UpString &= "NOT (|"
                         UpString = UpString & ParentMember.Level.Hierarchy.UniqueName & ".CurrentMember.Parent IS " & ParentMember.UniqueName & ".Parent|"
                         UpString &= " OR |"
@@ -615,8 +615,8 @@ Partial Public Class ParserFunction
                         UpString &= ")|"
                         UpString &= ",|"
                         UpString = UpString & ParentMember.UniqueName & ".Parent|"
-                    ElseIf ParentMember.LinkedObject.GetType() Is GetType(PivotLevel) Then
-                        TargetLevel = CType(ParentMember.LinkedObject, PivotLevel)
+                    ElseIf ParentMember.Tag.GetType() Is GetType(PivotLevel) Then
+                        TargetLevel = CType(ParentMember.Tag, PivotLevel)
                         ' LevelCount is the target depth minus the member depth, so conditions are
                         ' only written when the linked level lies below ParentMember. Example:
                         ' member depth 2 and target depth 4 give LevelCount 2 and "NOT
@@ -658,8 +658,8 @@ Partial Public Class ParserFunction
                 Dim ParentMember As PivotMember
                 Dim UpString As String
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     UpString = String.Empty
                     UpString &= "Hierarchize|"
                     UpString &= "(|"
@@ -683,8 +683,8 @@ Partial Public Class ParserFunction
                 Dim IsolateString, ParentString, MemberName As String
                 Dim LevelCount, LevelIndex As Integer
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    ParentMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    ParentMember = CType(Tag, PivotMember)
                     IsolateString = String.Empty
                     IsolateString &= "Hierarchize|"
                     IsolateString &= "(|"
@@ -697,8 +697,8 @@ Partial Public Class ParserFunction
                     ' The depth rule is the same as in DrillUpMember, but the condition is kept
                     ' rather than negated. Only ParentMember and its descendants down LevelCount
                     ' levels stay; for example, LevelCount 1 keeps the member and its children.
-                    If Not ParentMember.LinkedObject Is Nothing AndAlso ParentMember.LinkedObject.GetType() Is GetType(PivotLevel) Then
-                        TargetLevel = CType(ParentMember.LinkedObject, PivotLevel)
+                    If Not ParentMember.Tag Is Nothing AndAlso ParentMember.Tag.GetType() Is GetType(PivotLevel) Then
+                        TargetLevel = CType(ParentMember.Tag, PivotLevel)
                         LevelCount = TargetLevel.Level.Depth - ParentMember.Level.Depth
                         IsolateString &= "(|"
                         ParentString = ".Parent"
@@ -729,13 +729,13 @@ Partial Public Class ParserFunction
 
                 ' Only an exact CalculatedMember is appended; anything else returns MyMdx
                 ' unchanged.
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(CalculatedMember) Then
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(CalculatedMember) Then
                     CalculatedString = String.Empty
                     ' The braces and comma put the calculated member after the existing set.
                     CalculatedString &= "{|"
                     CalculatedString = CalculatedString & MyMdx & "|"
                     CalculatedString &= ",|"
-                    CalculatedString &= CType(FunctionMember, CalculatedMember).UniqueName
+                    CalculatedString &= CType(Tag, CalculatedMember).UniqueName
                     CalculatedString &= "}|"
                     Return CalculatedString
                 Else
@@ -746,8 +746,8 @@ Partial Public Class ParserFunction
                 Dim RemovedMember As PivotMember
                 Dim RemoveBuilder As StringBuilder
 
-                If Not FunctionMember Is Nothing AndAlso FunctionMember.GetType() Is GetType(PivotMember) Then
-                    RemovedMember = CType(FunctionMember, PivotMember)
+                If Not Tag Is Nothing AndAlso Tag.GetType() Is GetType(PivotMember) Then
+                    RemovedMember = CType(Tag, PivotMember)
                     RemoveBuilder = New StringBuilder(String.Empty)
                     RemoveBuilder.Append("Filter|")
                     RemoveBuilder.Append("(|")
@@ -760,99 +760,99 @@ Partial Public Class ParserFunction
                 End If
 
             Case "TopCount", "TopPercent", "TopSum", "BottomCount", "BottomPercent", "BottomSum"
-                If Not ListParameters Is Nothing AndAlso ListParameters.Count > 0 Then
+                If Not FunctionParameters Is Nothing AndAlso FunctionParameters.Count > 0 Then
                     ' The count, percent or sum comes first, then Expression as the value ranked
                     ' on.
                     ReturnString &= ",|"
-                    If ListParameters(0).Value = "" Then
-                        ReturnString &= ListParameters(0).ParameterValue.Text
+                    If FunctionParameters(0).ValueExpression = "" Then
+                        ReturnString &= FunctionParameters(0).ValueExpression
                     Else
-                        ReturnString &= ListParameters(0).Value
+                        ReturnString &= FunctionParameters(0).ValueExpression
                     End If
                     ReturnString &= ", |"
-                    ReturnString = ReturnString & ListParameters(0).Expression & "|"
+                    ReturnString = ReturnString & FunctionParameters(0).Expression & "|"
                 End If
 
             Case "NonEmpty"
-                If Not ListParameters Is Nothing AndAlso ListParameters.Count > 0 Then
+                If Not FunctionParameters Is Nothing AndAlso FunctionParameters.Count > 0 Then
                     ' NonEmpty gets only Expression as its second argument; Value is not used.
                     ReturnString &= ", |"
-                    ReturnString = ReturnString & ListParameters(0).Expression & "|"
+                    ReturnString = ReturnString & FunctionParameters(0).Expression & "|"
                 End If
 
             Case "Head", "Tail"
-                If Not ListParameters Is Nothing AndAlso ListParameters.Count > 0 Then
+                If Not FunctionParameters Is Nothing AndAlso FunctionParameters.Count > 0 Then
                     ReturnString &= ",|"
-                    If ListParameters(0).Value = "" Then
-                        ReturnString &= ListParameters(0).ParameterValue.Text
+                    If FunctionParameters(0).ValueExpression = "" Then
+                        ReturnString &= FunctionParameters(0).ValueExpression
                     Else
-                        ReturnString &= ListParameters(0).Value
+                        ReturnString &= FunctionParameters(0).ValueExpression
                     End If
                     ReturnString &= "|"
                 End If
 
             Case "Order"
-                If Not ListParameters Is Nothing AndAlso ListParameters.Count > 0 Then
+                If Not FunctionParameters Is Nothing AndAlso FunctionParameters.Count > 0 Then
                     ReturnString &= ", |"
-                    ReturnString = ReturnString & ListParameters(0).Expression & "|"
+                    ReturnString = ReturnString & FunctionParameters(0).Expression & "|"
                     ' With one parameter, its Value is the third argument. With two, the second
                     ' parameter's Value is used instead. With three or more, no third argument is
                     ' written.
-                    Select Case ListParameters.Count - 1
+                    Select Case FunctionParameters.Count - 1
                         Case 0
-                            ReturnString = ReturnString & ", " & ListParameters(0).Value & "|"
+                            ReturnString = ReturnString & ", " & FunctionParameters(0).ValueExpression & "|"
                         Case 1
-                            ReturnString = ReturnString & ", " & ListParameters(1).Value & "|"
+                            ReturnString = ReturnString & ", " & FunctionParameters(1).ValueExpression & "|"
                     End Select
                 End If
 
             Case "Filter", "Remove"
                 Dim BetweenCondition, OutsideCondition As String
 
-                If Not ListParameters Is Nothing AndAlso ListParameters.Count > 0 Then
+                If Not FunctionParameters Is Nothing AndAlso FunctionParameters.Count > 0 Then
                     ReturnString &= ", |"
 
-                    If ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorNot Then
-                        ReturnString = ReturnString & ListParameters(0).NotExpression & vbCrLf
+                    If FunctionParameters(0).Operator = CVFunctionOperator.OperatorNot Then
+                        ReturnString = ReturnString & FunctionParameters(0).MembersExpression & vbCrLf
                         ReturnString &= "|"
-                    ElseIf ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorBetween Then
+                    ElseIf FunctionParameters(0).Operator = CVFunctionOperator.OperatorBetween Then
                         BetweenCondition = String.Empty
                         BetweenCondition &= "(|"
-                        BetweenCondition &= ListParameters(0).Expression
+                        BetweenCondition &= FunctionParameters(0).Expression
                         BetweenCondition &= " >= "
-                        BetweenCondition = BetweenCondition & ListParameters(0).Value & "|"
+                        BetweenCondition = BetweenCondition & FunctionParameters(0).ValueExpression & "|"
                         BetweenCondition &= ")|"
                         BetweenCondition &= " AND |"
                         BetweenCondition &= "(|"
-                        BetweenCondition &= ListParameters(0).Expression
+                        BetweenCondition &= FunctionParameters(0).Expression
                         BetweenCondition &= " <= "
-                        BetweenCondition = BetweenCondition & ListParameters(0).Value2 & "|"
+                        BetweenCondition = BetweenCondition & FunctionParameters(0).ValueExpression2 & "|"
                         BetweenCondition &= ")|"
                         ReturnString &= BetweenCondition
                         ' Exit Select leaves the outer Select Case, not the operator Select
                         ' further down. A Between or Outside test therefore gets no extra operator
                         ' or value and goes straight to the closing ")|" at the end of the method.
                         Exit Select
-                    ElseIf ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorOutside Then
+                    ElseIf FunctionParameters(0).Operator = CVFunctionOperator.OperatorOutside Then
                         OutsideCondition = String.Empty
                         OutsideCondition &= "(|"
-                        OutsideCondition &= ListParameters(0).Expression
+                        OutsideCondition &= FunctionParameters(0).Expression
                         OutsideCondition &= " <= "
-                        OutsideCondition = OutsideCondition & ListParameters(0).Value & "|"
+                        OutsideCondition = OutsideCondition & FunctionParameters(0).ValueExpression & "|"
                         OutsideCondition &= ")|"
                         OutsideCondition &= " OR |"
                         OutsideCondition &= "(|"
-                        OutsideCondition &= ListParameters(0).Expression
+                        OutsideCondition &= FunctionParameters(0).Expression
                         OutsideCondition &= " >= "
-                        OutsideCondition = OutsideCondition & ListParameters(0).Value2 & "|"
+                        OutsideCondition = OutsideCondition & FunctionParameters(0).ValueExpression2 & "|"
                         OutsideCondition &= ")|"
                         ReturnString &= OutsideCondition
                         Exit Select
                     Else
-                        ReturnString &= ListParameters(0).Expression
+                        ReturnString &= FunctionParameters(0).Expression
                     End If
 
-                    Select Case ListParameters(0).FunctionOperator
+                    Select Case FunctionParameters(0).Operator
                         Case CVFunctionOperator.OperatorNone
                             ReturnString &= " none "
                         Case CVFunctionOperator.OperatorLess
@@ -869,12 +869,12 @@ Partial Public Class ParserFunction
                             ReturnString &= " <> "
                     End Select
 
-                    If Not (ListParameters(0).FunctionOperator = CVFunctionOperator.OperatorNot) Then
+                    If Not (FunctionParameters(0).Operator = CVFunctionOperator.OperatorNot) Then
                         ReturnString &= "|"
-                        If ListParameters(0).Value = "" Then
-                            ReturnString = ReturnString & ListParameters(0).ParameterValue.Text & "|"
+                        If FunctionParameters(0).ValueExpression = "" Then
+                            ReturnString = ReturnString & FunctionParameters(0).ValueExpression & "|"
                         Else
-                            ReturnString = ReturnString & ListParameters(0).Value & "|"
+                            ReturnString = ReturnString & FunctionParameters(0).ValueExpression & "|"
                         End If
                     End If
                 End If

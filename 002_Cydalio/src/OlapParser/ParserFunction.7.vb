@@ -26,7 +26,7 @@ Namespace OlapParser
                     If Me.FunctionParameters(0).ValueExpression = "" Then
                         ' An empty Value falls back to the member's unique name, so Member must be
                         ' set whenever Value is empty.
-                        FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
+                        FunctionTemplate &= Me.FunctionParameters(0).MembersExpression
                     Else
                         FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                     End If
@@ -40,7 +40,7 @@ Namespace OlapParser
                 bHasParameters = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
                 If bHasParameters Then
                     If Me.FunctionParameters(0).ValueExpression = "" Then
-                        FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
+                        FunctionTemplate &= Me.FunctionParameters(0).MembersExpression
                     Else
                         FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                     End If
@@ -48,7 +48,7 @@ Namespace OlapParser
 
             ElseIf JustFirstItemName = "Order" Then
                 bHasParameters = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
-                If bHasParameters AndAlso Me.FunctionParameters(0).Name <> "" Then
+                If bHasParameters AndAlso Me.FunctionParameters(0).Expression <> "" Then
                     NameParts = Split(Me.FunctionItemName, " -")
 
                     ' OrderByABC drops the sort expression, so only the direction is emitted, for
@@ -56,7 +56,7 @@ Namespace OlapParser
                     If NameParts(0) IsNot Nothing AndAlso NameParts(0) = "OrderByABC" Then
                         FunctionTemplate = ""
                     Else
-                        FunctionTemplate = FunctionTemplate & ", " & Me.FunctionParameters(0).Name
+                        FunctionTemplate = FunctionTemplate & ", " & Me.FunctionParameters(0).Expression
                     End If
 
                     ' The direction is read from the last parameter when there are one or two
@@ -98,7 +98,7 @@ Namespace OlapParser
                         ' Only the text between the first and second "CAPTIONS" markers is used,
                         ' and a missing marker yields "NOT ()". For example, "xCAPTIONSa|b" gives
                         ' "NOT (a OR b)".
-                        CaptionParts = Split(Me.FunctionParameters(0).Name, "CAPTIONS")
+                        CaptionParts = Split(Me.FunctionParameters(0).Expression, "CAPTIONS")
                         If CaptionParts.Length > 1 Then
                             strExpression = CaptionParts(1)
                         End If
@@ -127,7 +127,7 @@ Namespace OlapParser
                         End Select
 
                         If Me.FunctionParameters(0).ValueExpression = "" Then
-                            FunctionTemplate &= Me.FunctionParameters(0).Member.UniqueName
+                            FunctionTemplate &= Me.FunctionParameters(0).MembersExpression
                         Else
                             FunctionTemplate &= Me.FunctionParameters(0).ValueExpression
                         End If

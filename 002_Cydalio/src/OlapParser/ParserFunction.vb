@@ -81,6 +81,13 @@ Partial Public Class ParserFunction
             mvarFunctionStandardOrder = value
         End Set
     End Property
+    ' The parameters as they stand inside the function's parentheses, separated by commas.
+    Public ReadOnly Property FunctionParametersString() As String
+        Get
+            If Me.mvarFunctionParameters Is Nothing Then Return String.Empty
+            Return String.Join(", ", Me.mvarFunctionParameters.Select(Function(p) p.TupleExpression))
+        End Get
+    End Property
     Public Property FunctionParameters() As ParserFunctionParameters
         Get
             'Do not use this property to add new parameters, always use AddFunctionParameter() instead

@@ -69,6 +69,13 @@ Public Class CVInnerFunction
     End Set
   End Property
 
+  ' The sort flag and kind of function that a parser function hands over (GetCVInnerFunction).
+
+  Public Property FunctionIsSort As Boolean
+
+  Public Property Type As Cydalio.Common.Constants.PredefinedMdxFunctions
+
+
   Public Property FunctionStandardOrder() As Boolean
     Get
       Return mvarFunctionStandardOrder

@@ -42,6 +42,8 @@ Namespace Connectors.Olap
         OperatorLessThan = OperatorLess
         OperatorLessThanOrEqual = OperatorLessOrEqual
         OperatorGreaterThanOrEqual = OperatorMoreOrEqual
+        OperatorGreaterOrEqual = OperatorMoreOrEqual
+        OperatorGreater = OperatorMore
         OperatorGreaterThan = OperatorMore
         OperatorNotEqual = OperatorDifferent
         OperatorMajorThan = OperatorMore
