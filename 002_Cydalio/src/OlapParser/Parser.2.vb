@@ -46,7 +46,7 @@ Partial Public Class Parser
         If MyObject Is Nothing Then Exit Sub
 
         ' Objects that are not measures are dropped without notice.
-        myCondition = Not MyObject.IsMeasure
+        myCondition = Not MyObject.IsValidObject
         If myCondition Then Exit Sub
 
         ParserObjects.Add(MyObject)
@@ -64,7 +64,7 @@ Partial Public Class Parser
 
         If MyObject Is Nothing Then Exit Sub
 
-        myCondition = Not MyObject.IsMeasure
+        myCondition = Not MyObject.IsValidObject
         If myCondition Then Exit Sub
 
         If ParserObjects.Count > 0 Then
@@ -91,7 +91,7 @@ Partial Public Class Parser
 
         End If
 
-        If MyExtract Then Call RefreshParserObjects()
+        If MyExtract Then Call ExtractParserObjects()
 
     End Sub
 

@@ -56,7 +56,7 @@ Partial Public Class Parser
             MyFunction = String.Empty
             IsMemberVisible = True
 
-            MyHierarchyItemText = MyParserObject.GetDisplayText
+            MyHierarchyItemText = MyParserObject.UniqueName
             MyHierarchyName = MyParserObject.Caption
             Select Case MyParserObject.Type
                 Case ParserObjectEnum.Hierarchy
@@ -70,7 +70,7 @@ Partial Public Class Parser
                     ' The exact type match means only a Measure itself, not a derived type,
                     ' passes; only user-defined measures supply an expression.
                     If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(Measure) Then
-                        MySwitch = ((CType(MyParserObject.ServerObject, Measure)).MeasureScope = MeasureScopeEnum.UserDefined)
+                        MySwitch = ((CType(MyParserObject.ServerObject, Measure)).Scope = MeasureScopeEnum.UserDefined)
                         If MySwitch Then MyFunction = CType(MyParserObject.ServerObject, Measure).WithMemberExpression
                     End If
                 Case ParserObjectEnum.MeasureGroup
@@ -96,7 +96,7 @@ Partial Public Class Parser
 
                             ' For normal calculated members, AllowCount follows IsMDXFunction
                             ' rather than staying true.
-                            IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedMember).IsMDXFunction
+                            IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedMember).Visible
 
                             MyFunction = CType(MyParserObject.ServerObject, CalculatedMember).WithMemberExpression(Nothing, "", "", Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
 
@@ -109,7 +109,7 @@ Partial Public Class Parser
                     MyParserObjectType = ParserObjectEnum.CalculatedSet
                     If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CalculatedSet) Then
                         MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).Expression
-                        IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedSet).IsMdxFunction
+                        IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedSet).Visible
                     End If
                 Case ParserObjectEnum.CVRangeMember
                     MyParserObjectType = ParserObjectEnum.CVRangeMember
@@ -168,11 +168,11 @@ Partial Public Class Parser
             ' Case Else and stay Undefined.
             MyMember = New ParserMember(MyHierarchyItemText, MyHierarchyName, MyParserObjectType, False)
 
-            MyMember.Visible = MyParserObject.Visible
+            MyMember.Include = MyParserObject.IsValidObject
 
             MyMember.AllowCount = IsMemberVisible
             ' A null, empty or whitespace-only function leaves WithExpression unset.
-            MySwitch = Not Functions.IsNullOrWhitespace(MyFunction)
+            MySwitch = Not String.IsNullOrWhiteSpace(MyFunction)
 
             'Single Member CalculatedMember, CalculatedSet, NamedSet
             If MySwitch Then MyMember.WithExpression = MyFunction
@@ -185,7 +185,7 @@ Partial Public Class Parser
 
         ' This runs once, after every member is in place, and only if a non-normal calculated
         ' member was seen.
-        If MySwitch1 Then Me.ProcessSpecialMembers()
+        If MySwitch1 Then Me.ExtractCalculatedMembers()
 
     End Sub
 
@@ -212,7 +212,7 @@ Partial Public Class Parser
         If Not MySwitch Then Exit Sub
 
         ' The snapshot can be Nothing here when there were no hierarchies before.
-        Me.ApplyHierarchySettings(MyTempParserHierarchies)
+        Me.UpdateDisplayMode(MyTempParserHierarchies)
 
         ' Earlier items are carried over only when the previous layout was interleaved.
         MySwitch = MyTempParserHierarchies IsNot Nothing AndAlso MyTempParserHierarchies.Count > 0 AndAlso MyTempParserHierarchies.IsFunctionDefined

@@ -26,7 +26,7 @@ Namespace OlapParser
 
             Me.ParserHierarchies.Clear()
 
-            Me.ExtractHierarchies()
+            Me.ExtractParserObjects()
 
             ' If extraction yields no hierarchies, the method returns here, and the functions held
             ' in the snapshot are dropped.
@@ -34,7 +34,7 @@ Namespace OlapParser
                 Exit Sub
             End If
 
-            Me.MergeHierarchies(LHierarchies)
+            Me.UpdateDisplayMode(LHierarchies)
 
             Dim Hi As ParserHierarchy
             Dim Ha As ParserHierarchy

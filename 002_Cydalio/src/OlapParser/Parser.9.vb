@@ -174,7 +174,7 @@ Partial Public Class Parser
 
     Me.ParserHierarchies.Clear()
 
-    Me.RemoveWhereClause()
+    Me.ParserFilterMembers.Clear()
 
     If Not (Me.ParserHierarchies Is Nothing) AndAlso Me.ParserHierarchies.Count > 0 Then
       Me.UpdateDisplayMode(MyParserHierarchies)

@@ -148,7 +148,7 @@ Partial Public Class Parser
             End If
             ' Rebuilt from the header on every read, so reading it again replaces the text rather
             ' than appending to it.
-            Me.mvarWithMdx = Me.funcGetHeader()
+            Me.mvarWithMdx = Me.GetWithExpression()
             'need the setTotal BEFORE the withSet
             If String.IsNullOrEmpty(Me.mvarWithSetTotal) = False Then
                 Me.mvarWithMdx &= vbCrLf

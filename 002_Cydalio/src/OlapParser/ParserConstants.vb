@@ -6,6 +6,16 @@ Partial Public Class Parser
     ''' Rebuilds the property clause on every call. It starts empty and stays empty when there are
     ''' no hierarchies or none of them offers a requested property.
     ''' </summary>
+    ' True when the text is empty, or, given a second text, when both are the same ignoring case.
+    Private Shared Function StrTextCompare(ByVal MyText As String, Optional ByVal MyCompare As String = "") As Boolean
+        Return String.Equals(If(MyText, String.Empty), MyCompare, StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ' Appends a field and its separator to the text.
+    Private Shared Function StrConcatFlds(ByVal MyText As String, ByVal MyField As String, ByVal MySeparator As String) As String
+        Return MyText & MyField & MySeparator
+    End Function
+
     <MethodImpl(MethodImplOptions.NoInlining)> Private Sub ExtractParserMemberProperties()
         Dim setString As Cydalio.Common.Strings.CPStrings
         Dim setLevel As Cydalio.Connectors.Olap.Level
@@ -21,7 +31,7 @@ Partial Public Class Parser
         setString = New Cydalio.Common.Strings.CPStrings
         For Each setHierarchy As ParserHierarchy In mvarParserHierarchies
             ' Only hierarchies that are not themselves property hierarchies contribute names.
-            setExit = (Not setHierarchy.Hierarchy.IsProperty)
+            setExit = (Not setHierarchy.Hierarchy.IsMeasureHierarchy)
             If setExit Then
                 setHasProperties = (setHierarchy.ParserMemberProperties.Count > 0)
                 If setHasProperties Then
@@ -29,10 +39,10 @@ Partial Public Class Parser
                         For Each setLevel In setHierarchy.Hierarchy.Levels
                             ' The Count check comes first so that the indexer is never used on an
                             ' empty collection, since AndAlso short-circuits.
-                            setFound = (setLevel.LevelProperties.Count > 0 AndAlso setLevel.LevelProperties(setProperty.Property) IsNot Nothing)
+                            setFound = (setLevel.LevelProperties.Count > 0 AndAlso setLevel.LevelProperties(setProperty.Name) IsNot Nothing)
                             ' A name is added once for each level that offers it, so the same name
                             ' can appear more than once.
-                            If setFound Then setString.Add(setProperty.Property)
+                            If setFound Then setString.Add(setProperty.Name)
                         Next setLevel
                     Next setProperty
                 End If

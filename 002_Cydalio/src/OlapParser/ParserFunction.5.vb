@@ -38,8 +38,8 @@ Namespace OlapParser
                         If Tag.GetType Is GetType(PivotMember) Then
                             Dim pivotmember As PivotMember = CType(Tag, PivotMember)
                             xml.Append("<PivotMember>")
-                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.Name))
-                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Name))
+                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.UniqueName))
+                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Caption))
                             xml.Append(Replace("<UniqueName><![CDATA[XXX]]></UniqueName>", "XXX", pivotmember.UniqueName))
                             ' Level is dereferenced without a check, so the member must have a
                             ' level or this call throws.
@@ -63,8 +63,8 @@ Namespace OlapParser
                         If Tag.GetType Is GetType(PivotMember) Then
                             Dim pivotmember As PivotMember = CType(Tag, PivotMember)
                             xml.Append("<PivotMember>")
-                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.Name))
-                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Name))
+                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.UniqueName))
+                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Caption))
                             xml.Append(Replace("<UniqueName><![CDATA[XXX]]></UniqueName>", "XXX", pivotmember.UniqueName))
                             xml.Append(Replace("<Level><![CDATA[XXX]]></Level>", "XXX", pivotmember.Level.UniqueName))
                             xml.Append("</PivotMember>")
@@ -79,8 +79,8 @@ Namespace OlapParser
                             If pivotmember.Tag IsNot Nothing AndAlso pivotmember.Tag.GetType Is GetType(Level) Then
                                 Dim descendantlevel As Level = CType(pivotmember.Tag, Level)
                                 xml.Append("<PivotMember>")
-                                xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.Name))
-                                xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Name))
+                                xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.UniqueName))
+                                xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Caption))
                                 xml.Append(Replace("<UniqueName><![CDATA[XXX]]></UniqueName>", "XXX", pivotmember.UniqueName))
                                 xml.Append(Replace("<Level><![CDATA[XXX]]></Level>", "XXX", pivotmember.Level.UniqueName))
                                 ' This is the target level of the descendants request, taken from
@@ -95,8 +95,8 @@ Namespace OlapParser
                         If Tag.GetType Is GetType(PivotMember) Then
                             Dim pivotmember As PivotMember = CType(Tag, PivotMember)
                             xml.Append("<PivotMember>")
-                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.Name))
-                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Name))
+                            xml.Append(Replace("<Name><![CDATA[XXX]]></Name>", "XXX", pivotmember.UniqueName))
+                            xml.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", pivotmember.Caption))
                             xml.Append(Replace("<UniqueName><![CDATA[XXX]]></UniqueName>", "XXX", pivotmember.UniqueName))
                             xml.Append(Replace("<Level><![CDATA[XXX]]></Level>", "XXX", pivotmember.Level.UniqueName))
 
