@@ -17,10 +17,10 @@ Namespace OlapParser
 
             strParserKey = String.Empty
             For i = 0 To mvarParserObjects.Count - 1
-                If Not mvarParserObjects(i).ParserHierarchy Is Nothing Then
+                If Not mvarParserObjects.Item(i).ParserHierarchy Is Nothing Then
                     ' An object whose hierarchy key is not in mvarParserHierarchies is skipped
                     ' like one without a hierarchy.
-                    objParserHierarchy = mvarParserHierarchies(mvarParserObjects(i).ParserHierarchy.Key)
+                    objParserHierarchy = mvarParserHierarchies(mvarParserObjects.Item(i).ParserHierarchy.UniqueName)
                     If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         'Insert the replacement in front of the first object of the hierarchy
                         mvarParserObjects.Insert(i, MyReplaceObject)
@@ -39,9 +39,9 @@ Namespace OlapParser
                 ' different hierarchy. A replacement with the same key goes through duplicate
                 ' removal instead.
                 If MyHierarchy.UniqueName = MyReplaceObject.ParserHierarchy.UniqueName Then
-                    mvarParserObjects = mvarParserObjects.RemoveDuplicates(MyReplaceObject)
+                    mvarParserObjects = mvarParserObjects.Clone(MyReplaceObject)
                 Else
-                    mvarParserObjects = mvarParserObjects.RemoveHierarchy(strParserKey)
+                    mvarParserObjects = mvarParserObjects.Clone(strParserKey)
                 End If
             End If
 
@@ -55,12 +55,12 @@ Namespace OlapParser
 
             'Rebuild the hierarchies
             ParserHierarchies.Clear()
-            LoadParserHierarchies()
+            ExtractParserObjects()
 
             ' When the rebuild produces no hierarchies, the saved functions are dropped.
             If ParserHierarchies Is Nothing OrElse ParserHierarchies.Count = 0 Then Exit Sub
 
-            SynchronizeParserHierarchies(objParserHierarchies)
+            UpdateDisplayMode(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
             If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then
@@ -94,8 +94,8 @@ Namespace OlapParser
 
             strParserKey = String.Empty
             For i = 0 To mvarParserObjects.Count - 1
-                If Not mvarParserObjects(i).ParserHierarchy Is Nothing Then
-                    objParserHierarchy = mvarParserHierarchies(mvarParserObjects(i).ParserHierarchy.Key)
+                If Not mvarParserObjects.Item(i).ParserHierarchy Is Nothing Then
+                    objParserHierarchy = mvarParserHierarchies(mvarParserObjects.Item(i).ParserHierarchy.UniqueName)
                     If Not objParserHierarchy Is Nothing AndAlso objParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         'Insert the replacements in front of the first object of the hierarchy
                         mvarParserObjects.InsertRange(i, MyReplaceObjects)
@@ -108,10 +108,10 @@ Namespace OlapParser
             If Not String.IsNullOrEmpty(strParserKey) Then
                 ' Only the first replacement object decides which branch runs. The collection must
                 ' be non-empty, and its first object must have a ParserHierarchy.
-                If MyHierarchy.UniqueName = MyReplaceObjects(0).ParserHierarchy.Key Then
-                    mvarParserObjects = mvarParserObjects.RemoveDuplicates(MyReplaceObjects)
+                If MyHierarchy.UniqueName = MyReplaceObjects.Item(0).ParserHierarchy.UniqueName Then
+                    mvarParserObjects = mvarParserObjects.Clone(MyReplaceObjects)
                 Else
-                    mvarParserObjects = mvarParserObjects.RemoveHierarchy(strParserKey)
+                    mvarParserObjects = mvarParserObjects.Clone(strParserKey)
                 End If
             End If
 
@@ -123,11 +123,11 @@ Namespace OlapParser
 
             'Rebuild the hierarchies
             ParserHierarchies.Clear()
-            LoadParserHierarchies()
+            ExtractParserObjects()
 
             If ParserHierarchies Is Nothing OrElse ParserHierarchies.Count = 0 Then Exit Sub
 
-            SynchronizeParserHierarchies(objParserHierarchies)
+            UpdateDisplayMode(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
             If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then
@@ -157,15 +157,15 @@ Namespace OlapParser
                 objParserHierarchies = ParserHierarchies.Clone(ParserHierarchies.IsFunctionDefined, True)
             End If
 
-            mvarParserObjects = mvarParserObjects.RemoveHierarchy(MyHierarchy.UniqueName)
+            mvarParserObjects = mvarParserObjects.Clone(MyHierarchy.UniqueName)
 
             'Rebuild the hierarchies
             ParserHierarchies.Clear()
-            LoadParserHierarchies()
+            ExtractParserObjects()
 
             If ParserHierarchies Is Nothing OrElse ParserHierarchies.Count = 0 Then Exit Sub
 
-            SynchronizeParserHierarchies(objParserHierarchies)
+            UpdateDisplayMode(objParserHierarchies)
 
             'Restore the functions of the other hierarchies
             If Not objParserHierarchies Is Nothing AndAlso objParserHierarchies.Count > 0 AndAlso objParserHierarchies.IsFunctionDefined Then

@@ -44,12 +44,12 @@ Partial Public Class Parser
             End If
         End If
 
-        Me.ParserHierarchies.Reset()
+        Me.ParserHierarchies.Clear()
 
-        Call AddParserObjectNodes()
+        Call ExtractParserObjects()
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
-            Call ReparseMissingHierarchies(MyCompoundHierarchy)
+            Call UpdateDisplayMode(MyCompoundHierarchy)
         End If
 
     End Sub
@@ -69,9 +69,9 @@ Partial Public Class Parser
             MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
-        Me.ParserHierarchies.Reset()
+        Me.ParserHierarchies.Clear()
 
-        Call AddParserObjectNodes()
+        Call ExtractParserObjects()
 
         Dim HierarchyExists As Boolean
 
@@ -80,7 +80,7 @@ Partial Public Class Parser
             ' This runs before the function copy, so the existence check below sees the
             ' hierarchies as they are after the reparse. MyCompoundHierarchy is Nothing here when
             ' there were no hierarchies before the rebuild.
-            Call ReparseMissingHierarchies(MyCompoundHierarchy)
+            Call UpdateDisplayMode(MyCompoundHierarchy)
 
             'Add parse objects to hierarchy
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
@@ -119,15 +119,15 @@ Partial Public Class Parser
             MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
-        Me.ParserHierarchies.Reset()
+        Me.ParserHierarchies.Clear()
 
-        Call AddParserObjectNodes()
+        Call ExtractParserObjects()
 
         Dim HierarchyExists As Boolean
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
 
-            Call ReparseMissingHierarchies(MyCompoundHierarchy)
+            Call UpdateDisplayMode(MyCompoundHierarchy)
 
             'Add parse objects to hierarchy
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
@@ -168,9 +168,9 @@ Partial Public Class Parser
         ' below still runs.
         For MyParserObjectIndex = 0 To mvarParserObjects.Count - 1
 
-            If Not mvarParserObjects(MyParserObjectIndex).Hierarchy Is Nothing Then
+            If Not mvarParserObjects.Item(MyParserObjectIndex).ParserHierarchy Is Nothing Then
 
-                MyParserHierarchy = DirectCast(mvarParserHierarchies.Item(mvarParserObjects(MyParserObjectIndex).Hierarchy.Key), Cydalio.OlapParser.ParserHierarchy)
+                MyParserHierarchy = DirectCast(mvarParserHierarchies.Item(mvarParserObjects.Item(MyParserObjectIndex).ParserHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
 
                 ' A parser object whose hierarchy key is not in mvarParserHierarchies gives
                 ' Nothing here and is skipped.
@@ -202,13 +202,13 @@ Partial Public Class Parser
             MyCompoundHierarchy = DirectCast(Me.ParserHierarchies, Cydalio.OlapParser.ParserHierarchies).Clone(Me.ParserHierarchies.IsFunctionDefined, True)
         End If
 
-        Me.ParserHierarchies.Reset()
+        Me.ParserHierarchies.Clear()
 
-        Call AddParserObjectNodes()
+        Call ExtractParserObjects()
 
         If Not Me.ParserHierarchies Is Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
 
-            Call ReparseMissingHierarchies(MyCompoundHierarchy)
+            Call UpdateDisplayMode(MyCompoundHierarchy)
 
             If Not MyCompoundHierarchy Is Nothing AndAlso MyCompoundHierarchy.Count > 0 AndAlso MyCompoundHierarchy.IsFunctionDefined Then
 

@@ -32,10 +32,10 @@ Namespace OlapParser
 			'Insert the replacement objects before or after the ParserHierarchy that matches MyHierarchy
 			For Counter = 0 To mvarParserObjects.Count - 1
 
-				If mvarParserObjects(Counter).ParserHierarchy IsNot Nothing Then
+				If mvarParserObjects.Item(Counter).ParserHierarchy IsNot Nothing Then
 
 					' Parts whose hierarchy is not in mvarParserHierarchies are skipped.
-					MyPH = mvarParserHierarchies(mvarParserObjects(Counter).ParserHierarchy.Name)
+					MyPH = mvarParserHierarchies(mvarParserObjects.Item(Counter).ParserHierarchy.Name)
 
 					If MyPH IsNot Nothing AndAlso MyPH.Name = MyHierarchy.Name Then
 
@@ -76,11 +76,11 @@ Namespace OlapParser
 			End If
 
 			Me.ParserHierarchies.Clear()
-			Me.Parse()
+			Me.ExtractParserObjects()
 
 			If Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
 
-				Me.MergeHierarchies(SearchParserHierarchies)
+				Me.UpdateDisplayMode(SearchParserHierarchies)
 
 				If SearchParserHierarchies IsNot Nothing AndAlso SearchParserHierarchies.Count > 0 AndAlso SearchParserHierarchies.IsFunctionDefined Then
 
@@ -119,9 +119,9 @@ Namespace OlapParser
 			'Insert the source object before the ParserHierarchy that matches MyHierarchy
 			For Location = 0 To mvarParserObjects.Count - 1
 
-				If mvarParserObjects(Location).ParserHierarchy IsNot Nothing Then
+				If mvarParserObjects.Item(Location).ParserHierarchy IsNot Nothing Then
 
-					MyPH = mvarParserHierarchies(mvarParserObjects(Location).ParserHierarchy.Name)
+					MyPH = mvarParserHierarchies(mvarParserObjects.Item(Location).ParserHierarchy.Name)
 
 					If MyPH IsNot Nothing AndAlso MyPH.Name = MyHierarchy.Name Then
 
@@ -139,7 +139,7 @@ Namespace OlapParser
 
 			' Merge returns the collection that replaces the list. It runs even when no match was
 			' found.
-			mvarParserObjects = mvarParserObjects.Merge(MySourceObject)
+			mvarParserObjects = mvarParserObjects.Clone(MySourceObject)
 
 			Me.AddHierarchy(MyHierarchy, MyReplaceObject, MyAddBefore)
 
@@ -153,9 +153,9 @@ Namespace OlapParser
 			'Insert the source object before the ParserHierarchy that matches MyHierarchy
 			For Location = 0 To mvarParserObjects.Count - 1
 
-				If mvarParserObjects(Location).ParserHierarchy IsNot Nothing Then
+				If mvarParserObjects.Item(Location).ParserHierarchy IsNot Nothing Then
 
-					MyPH = mvarParserHierarchies(mvarParserObjects(Location).ParserHierarchy.Name)
+					MyPH = mvarParserHierarchies(mvarParserObjects.Item(Location).ParserHierarchy.Name)
 
 					If MyPH IsNot Nothing AndAlso MyPH.Name = MyHierarchy.Name Then
 
@@ -169,7 +169,7 @@ Namespace OlapParser
 
 			Next
 
-			mvarParserObjects = mvarParserObjects.Merge(MySourceObject)
+			mvarParserObjects = mvarParserObjects.Clone(MySourceObject)
 
 			Me.AddHierarchy(MyHierarchy, MyReplaceObjects, MyAddBefore)
 
@@ -220,11 +220,11 @@ Namespace OlapParser
 				mvarParserObjects.Remove(MyParserObject)
 
 				Me.ParserHierarchies.Clear()
-				Me.Parse()
+				Me.ExtractParserObjects()
 
 				If Me.ParserHierarchies IsNot Nothing AndAlso Me.ParserHierarchies.Count > 0 Then
 
-					Me.MergeHierarchies(MyParserHierarchies)
+					Me.UpdateDisplayMode(MyParserHierarchies)
 
 					If MyParserHierarchies IsNot Nothing AndAlso MyParserHierarchies.Count > 0 AndAlso MyParserHierarchies.IsFunctionDefined Then
 

@@ -12,7 +12,7 @@ Namespace OlapParser
                 ' Matches only objects whose type is exactly CalculatedSet, not a derived type,
                 ' and whose hierarchy has the same unique name as the given set's. The name is
                 ' compared on the next line.
-                If MyObject.ServerObject Is Nothing = False AndAlso MyObject.ServerObject.GetType Is GetType(CalculatedSet) AndAlso MyObject.ParserHierarchy Is Nothing = False AndAlso MyObject.ParserHierarchy.UniqueName = MyCalculatedMember.Hierarchy.UniqueName Then
+                If MyObject.ServerObject Is Nothing = False AndAlso MyObject.ServerObject.GetType Is GetType(CalculatedSet) AndAlso MyObject.ParserHierarchy Is Nothing = False AndAlso MyObject.ParserHierarchy.UniqueName = MyCalculatedMember.Heirarchy.UniqueName Then
                     If CType(MyObject.ServerObject, CalculatedSet).Name = MyCalculatedMember.Name Then
                         MyFound = True
                         Exit For
@@ -26,19 +26,19 @@ Namespace OlapParser
                 If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
                     ' The snapshot is taken before Clear, so the old hierarchies and their
                     ' functions can be read back after the rebuild.
-                    MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsServer, True)
+                    MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
                 End If
                 mvarParserObjects.Remove(MyObject)
                 Me.ParserHierarchies.Clear()
-                Call RefreshParserHierarchies()
+                Call ExtractParserObjects()
 
                 If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
                     ' MyNewHierarchies is Nothing here when the list was empty before the removal.
-                    Call AddHierarchiesInSet(MyNewHierarchies)
+                    Call UpdateDisplayMode(MyNewHierarchies)
 
                     ' Functions carry over only from a server-side snapshot, and only to
                     ' hierarchies that still exist after the refresh.
-                    If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsServer Then
+                    If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsFunctionDefined Then
                         For Each MyParserHierarchy As ParserHierarchy In MyNewHierarchies
                             Dim MyTargetHierarchy As ParserHierarchy = Me.ParserHierarchies(MyParserHierarchy.UniqueName)
                             If MyParserHierarchy.ParserFunctions.Count > 0 And MyTargetHierarchy Is Nothing = False Then
@@ -63,8 +63,8 @@ Namespace OlapParser
             ' the start. The matched object shifts to MyCol + 1 and would match again, inserting
             ' repeatedly.
             For MyCol = 0 To mvarParserObjects.Count - 1
-                If mvarParserObjects(MyCol).ParserHierarchy Is Nothing = False Then
-                    MyCopyParserHierarchy = mvarParserHierarchies(mvarParserObjects(MyCol).ParserHierarchy.UniqueName)
+                If mvarParserObjects.Item(MyCol).ParserHierarchy Is Nothing = False Then
+                    MyCopyParserHierarchy = mvarParserHierarchies(mvarParserObjects.Item(MyCol).ParserHierarchy.UniqueName)
                     If MyCopyParserHierarchy Is Nothing = False AndAlso MyCopyParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         mvarParserObjects.Insert(MyCol, MyReplaceObject)
                         Exit For
@@ -74,16 +74,16 @@ Namespace OlapParser
 
             Dim MyNewHierarchies As ParserHierarchies = Nothing
             If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
-                MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsServer, True)
+                MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
             End If
-            mvarParserObjects = mvarParserObjects.Replace(MyReplaceObject)
+            mvarParserObjects = mvarParserObjects.Clone(MyReplaceObject)
             Me.ParserHierarchies.Clear()
-            Call RefreshParserHierarchies()
+            Call ExtractParserObjects()
 
             If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
-                Call AddHierarchiesInSet(MyNewHierarchies)
+                Call UpdateDisplayMode(MyNewHierarchies)
 
-                If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsServer Then
+                If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsFunctionDefined Then
                     For Each MyParserHierarchy As ParserHierarchy In MyNewHierarchies
                         ' The replaced hierarchy does not get its old functions back. Only the
                         ' other hierarchies regain theirs.
@@ -108,8 +108,8 @@ Namespace OlapParser
             ' Positions the range the same way as ReplaceParserObject, inserted once before the
             ' first object of the hierarchy.
             For MyCol = 0 To mvarParserObjects.Count - 1
-                If mvarParserObjects(MyCol).ParserHierarchy Is Nothing = False Then
-                    MyCopyParserHierarchy = mvarParserHierarchies(mvarParserObjects(MyCol).ParserHierarchy.UniqueName)
+                If mvarParserObjects.Item(MyCol).ParserHierarchy Is Nothing = False Then
+                    MyCopyParserHierarchy = mvarParserHierarchies(mvarParserObjects.Item(MyCol).ParserHierarchy.UniqueName)
                     If MyCopyParserHierarchy Is Nothing = False AndAlso MyCopyParserHierarchy.UniqueName = MyHierarchy.UniqueName Then
                         mvarParserObjects.InsertRange(MyCol, MyReplaceObjects)
                         Exit For
@@ -119,16 +119,16 @@ Namespace OlapParser
 
             Dim MyNewHierarchies As ParserHierarchies = Nothing
             If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
-                MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsServer, True)
+                MyNewHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
             End If
-            mvarParserObjects = mvarParserObjects.Replace(MyReplaceObjects)
+            mvarParserObjects = mvarParserObjects.Clone(MyReplaceObjects)
             Me.ParserHierarchies.Clear()
-            Call RefreshParserHierarchies()
+            Call ExtractParserObjects()
 
             If Me.ParserHierarchies Is Nothing = False AndAlso Me.ParserHierarchies.Count > 0 Then
-                Call AddHierarchiesInSet(MyNewHierarchies)
+                Call UpdateDisplayMode(MyNewHierarchies)
 
-                If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsServer Then
+                If MyNewHierarchies Is Nothing = False AndAlso MyNewHierarchies.Count > 0 AndAlso MyNewHierarchies.IsFunctionDefined Then
                     For Each MyParserHierarchy As ParserHierarchy In MyNewHierarchies
                         ' As in ReplaceParserObject, the replaced hierarchy starts without its
                         ' previous functions.

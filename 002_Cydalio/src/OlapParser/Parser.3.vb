@@ -203,7 +203,7 @@ Partial Public Class Parser
         ' The snapshot must be taken before Clear, because the rebuild discards the current items.
         If MySwitch Then MyTempParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
 
-        mvarParserObjects = mvarParserObjects.Add(MyHierarchies)
+        mvarParserObjects = mvarParserObjects.Clone(MyHierarchies)
         Me.ParserHierarchies.Clear()
         Me.ExtractParserObjects()
 
