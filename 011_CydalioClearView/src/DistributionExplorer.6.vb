@@ -551,13 +551,13 @@ Partial Public Class DistributionExplorer
     Friend Shared Function MinOf(ByVal b As Double, ByVal c As Double) As Double
         ' Math.Min returns NaN if either argument is NaN. One NaN point therefore carries into
         ' every later comparison made with this value.
-        Return Math.Min(b, c)
+        Return System.Math.Min(b, c)
     End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function MaxOf(ByVal b As Double, ByVal c As Double) As Double
         ' Math.Max treats NaN the same way as Math.Min.
-        Return Math.Max(b, c)
+        Return System.Math.Max(b, c)
     End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>

@@ -93,7 +93,7 @@ Partial Public Class PivotTableWindow
 
             ' Captions over 20 characters keep their first 20 and gain "...", so a 25-character
             ' name shows as 23 characters.
-            If Caption.Length > 20 Then FilterSplitButton.Text = Caption.Substring(0, Math.Min(20, Caption.Length)) & "..."
+            If Caption.Length > 20 Then FilterSplitButton.Text = Caption.Substring(0, System.Math.Min(20, Caption.Length)) & "..."
 
             ReplaceButton.SmallImage = Me.MenuImageList.Images(43)
 

@@ -285,7 +285,7 @@ Partial Public Class PivotTableWindow
                     ' Names over 20 characters are cut to their first 20 plus "...". For example,
                     ' a 25-character name shows as 23 characters.
                     If MyStyleName.Length > 20 Then
-                        Me.RMPivotStyles.Text = MyStyleName.Substring(0, Math.Min(20, MyStyleName.Length)) & "..."
+                        Me.RMPivotStyles.Text = MyStyleName.Substring(0, System.Math.Min(20, MyStyleName.Length)) & "..."
                     Else
                         Me.RMPivotStyles.Text = CurrentStyle
                     End If

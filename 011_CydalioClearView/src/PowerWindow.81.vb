@@ -102,7 +102,7 @@ Partial Public Class PowerWindow
                                     ' Longer labels are cut to 20 characters plus "...", so a
                                     ' 25-character name shows as 23 characters.
                                     If columnName.Length > 20 Then
-                                        ribbonSegment.Text = columnName.Substring(0, Math.Min(20, columnName.Length)) & "..."
+                                        ribbonSegment.Text = columnName.Substring(0, System.Math.Min(20, columnName.Length)) & "..."
                                     Else
                                         ribbonSegment.Text = columnName
                                     End If
@@ -130,7 +130,7 @@ Partial Public Class PowerWindow
                             If measureName Is Nothing OrElse measureName.Length = 0 Then measureName = CType(segmentMeasure.Name, String)
                             If measureName Is Nothing OrElse measureName.Length = 0 Then measureName = "Unknown"
                             If measureName.Length > 20 Then
-                                ribbonMeasures.Text = measureName.Substring(0, Math.Min(20, measureName.Length)) & "..."
+                                ribbonMeasures.Text = measureName.Substring(0, System.Math.Min(20, measureName.Length)) & "..."
                             Else
                                 ribbonMeasures.Text = measureName
                             End If
@@ -155,7 +155,7 @@ Partial Public Class PowerWindow
                                 ' Only the label text is cut; the tooltip keeps the full segment
                                 ' name.
                                 If segmentName.Length > 20 Then
-                                    groupTimeFrame.Text = segmentName.Substring(0, Math.Min(20, segmentName.Length)) & "..."
+                                    groupTimeFrame.Text = segmentName.Substring(0, System.Math.Min(20, segmentName.Length)) & "..."
                                 End If
 
                                 optionTimeFrame.LargeImage = Me.ImageList32.Images(45)

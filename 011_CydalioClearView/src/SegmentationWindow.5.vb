@@ -74,7 +74,7 @@ Partial Public Class SegmentationWindow
         ' Only the button text is shortened. A 25-character caption shows its first 20 characters
         ' plus "...", 23 in all. The submenu below keeps the full caption.
         If caption.Length > 20 Then
-            RSBSegSelectedMeasure.Text = caption.Substring(0, Math.Min(20, caption.Length)) & "..."
+            RSBSegSelectedMeasure.Text = caption.Substring(0, System.Math.Min(20, caption.Length)) & "..."
         Else
             RSBSegSelectedMeasure.Text = measure.Caption
         End If
