@@ -235,6 +235,9 @@ Public Class ReportPanelType
         End Set
     End Property
 
+    ' The data source the panel's query connects through, written into the report file.
+    Public Property DataSource() As Object
+
     Public Property Lag() As Integer
         Get
             ' As in ReportGroupType, a negative stored lag reads back as 0. For example, Lag = -5

@@ -5,12 +5,12 @@ Imports Cydalio.Common
 Imports Cydalio.Common.Functions
 Imports Cydalio.OlapServer
 Imports BaseBusinessObjectType = Cydalio.Common.BaseBusinessObjectType
-Imports ReportSheetType = Cydalio.ReportingServices.ReportSheetType
-Imports ReportSheetTypes = Cydalio.ReportingServices.ReportSheetTypes
-Imports ReportGroupType = Cydalio.ReportingServices.ReportGroupType
-Imports ReportSheetGroupTypes = Cydalio.ReportingServices.ReportGroupTypes
-Imports ReportPanelType = Cydalio.ReportingServices.ReportPanelType
-Imports ReportPanelTypes = Cydalio.ReportingServices.ReportPanelTypes
+Imports ReportSheetType = Cydalio.Solutions.ReportSheetType
+Imports ReportSheetTypes = Cydalio.Solutions.ReportSheetTypes
+Imports ReportGroupType = Cydalio.Solutions.ReportGroupType
+Imports ReportSheetGroupTypes = Cydalio.Solutions.ReportGroupTypes
+Imports ReportPanelType = Cydalio.Solutions.ReportPanelType
+Imports ReportPanelTypes = Cydalio.Solutions.ReportPanelTypes
 Imports LinkedParameter = Cydalio.Solutions.LinkedParameter
 Imports LinkedParameters = Cydalio.Solutions.LinkedParameters
 Imports Cydalio.ReportingServices
@@ -33,7 +33,7 @@ Partial Public Class SolutionFile
 
     ''' <summary>
     ''' Builds the whole solution definition as XML in mvarDocument, writes it to MyFileName,
-    ''' registers the file and, when EnableUsageToken is set, saves again with the solution name
+    ''' registers the file and, when IsDesignerSolution is set, saves again with the solution name
     ''' stamped in. MyReportSheetTypes is walked without a null check. MyLinkedParameters may be
     ''' Nothing or empty, and an empty LinkedParameters element is written in that case.
     ''' </summary>
@@ -42,7 +42,7 @@ Partial Public Class SolutionFile
             mvarDocument = New XmlDocument()
 
             ' The declaration names UTF-16 to match the Encoding.Unicode writer used for the first
-            ' save. XmlDocument.Save(String) in the usage-token step also takes its encoding from
+            ' save. XmlDocument.Save(String) in the designer step also takes its encoding from
             ' this declaration, so both saves produce UTF-16.
             Dim mvarXmlDeclaration As XmlDeclaration = mvarDocument.CreateXmlDeclaration("1.0", "UTF-16", "")
             Dim mvarRootElement As XmlElement
@@ -69,7 +69,7 @@ Partial Public Class SolutionFile
             Dim mvarChildLinkedParameter As LinkedParameter
             Dim mvarPanelDataSource As DataSource
 
-            Dim mvarQueryType As OlapServer.QueryTypeEnum
+            Dim mvarQueryType As QueryTypeEnum
 
             mvarRootElement = mvarDocument.CreateElement("Root")
             mvarDocument.AppendChild(mvarRootElement)
@@ -83,17 +83,17 @@ Partial Public Class SolutionFile
             PrepareDocElement(mvarRootElement, Nothing, "Description", Nothing, Nothing, String.Empty)
             ' Comments is always written, empty when MyComments is null or empty, so every file
             ' has the same root children.
-            If Not IsNullOrEmptyOrNothingString(MyComments) Then
+            If Not String.IsNullOrEmpty(MyComments) Then
                 PrepareDocElement(mvarRootElement, Nothing, "Comments", Nothing, Nothing, MyComments)
             Else
                 PrepareDocElement(mvarRootElement, Nothing, "Comments", Nothing, Nothing, String.Empty)
             End If
             ' CStr on a Boolean gives "True" or "False".
             PrepareDocElement(mvarRootElement, Nothing, "AllowCascading", Nothing, Nothing, CStr(MyAllowCascading))
-            mvarReportSheetTypesElement = CreateElement(mvarRootElement, "ReportSheets")
+            mvarReportSheetTypesElement = GetDocElement(mvarRootElement, "ReportSheets")
 
             For Each mvarReportSheetType In MyReportSheetTypes
-                mvarReportSheetTypeElement = CreateElement(mvarReportSheetTypesElement, "ReportSheet")
+                mvarReportSheetTypeElement = GetDocElement(mvarReportSheetTypesElement, "ReportSheet")
 
                 ' The sheet name comes from ToString, while groups and panels use their Name
                 ' property.
@@ -101,53 +101,53 @@ Partial Public Class SolutionFile
                 PrepareDocElement(mvarReportSheetTypeElement, Nothing, "ID", Nothing, Nothing, mvarReportSheetType.ID.ToString)
                 ' Enum values are stored by member name, so renaming an enum member changes what
                 ' existing files contain.
-                PrepareDocElement(mvarReportSheetTypeElement, Nothing, "Type", Nothing, Nothing, mvarReportSheetType.TypeEnum.ToString)
-                PrepareDocElement(mvarReportSheetTypeElement, Nothing, "Direction", Nothing, Nothing, mvarReportSheetType.DirectionEnum.ToString)
+                PrepareDocElement(mvarReportSheetTypeElement, Nothing, "Type", Nothing, Nothing, mvarReportSheetType.Type.ToString)
+                PrepareDocElement(mvarReportSheetTypeElement, Nothing, "Direction", Nothing, Nothing, mvarReportSheetType.Direction.ToString)
 
-                mvarReportGroupTypesElement = CreateElement(mvarReportSheetTypeElement, "ReportGroups")
+                mvarReportGroupTypesElement = GetDocElement(mvarReportSheetTypeElement, "ReportGroups")
                 For Each mvarReportGroupType In mvarReportSheetType.ReportGroupTypes
-                    mvarReportGroupTypeElement = CreateElement(mvarReportGroupTypesElement, "ReportGroup")
+                    mvarReportGroupTypeElement = GetDocElement(mvarReportGroupTypesElement, "ReportGroup")
 
-                    PrepareDocElement(mvarReportGroupTypeElement, Nothing, "Name", Nothing, Nothing, mvarReportGroupType.Name)
+                    PrepareDocElement(mvarReportGroupTypeElement, Nothing, "Name", Nothing, Nothing, mvarReportGroupType.ID)
                     PrepareDocElement(mvarReportGroupTypeElement, Nothing, "Lag", Nothing, Nothing, mvarReportGroupType.Lag.ToString)
 
-                    mvarReportPanelTypesElement = CreateElement(mvarReportGroupTypeElement, "ReportPanels")
+                    mvarReportPanelTypesElement = GetDocElement(mvarReportGroupTypeElement, "ReportPanels")
                     For Each mvarReportPanelType In mvarReportGroupType.ReportPanelTypes
-                        mvarReportPanelTypeElement = CreateElement(mvarReportPanelTypesElement, "ReportPanel")
+                        mvarReportPanelTypeElement = GetDocElement(mvarReportPanelTypesElement, "ReportPanel")
 
-                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Name", Nothing, Nothing, mvarReportPanelType.Name)
+                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Name", Nothing, Nothing, mvarReportPanelType.Text)
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "ID", Nothing, Nothing, mvarReportPanelType.ID.ToString)
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "PanelID", Nothing, Nothing, mvarReportPanelType.PanelID)
-                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Type", Nothing, Nothing, mvarReportPanelType.Enum.ToString)
-                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Usage", Nothing, Nothing, mvarReportPanelType.UsageEnum.ToString)
+                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Type", Nothing, Nothing, mvarReportPanelType.Type.ToString)
+                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Usage", Nothing, Nothing, mvarReportPanelType.QueryUsageMode.ToString)
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Lag", Nothing, Nothing, mvarReportPanelType.Lag.ToString)
 
                         ' Panel types not listed here get only the common elements above and no
                         ' query section. Every data-bound case also needs a non-null DataSource of
                         ' exactly type DataSource. Otherwise the panel is written without a query
                         ' section.
-                        Select Case mvarReportPanelType.Enum
-                            Case ReportPanelTypeEnum.SqlQuery
+                        Select Case mvarReportPanelType.Type
+                            Case QueryTypeEnum.MSSQLQuery
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     ' GetType Is compares exact types, so a subclass of DataSource
                                     ' does not match and gets no query section.
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, "SqlQuery")
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, "SqlQuery")
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "SqlConnection")
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "SqlConnection")
                                         ' Solution must be set on the data source. If it is
                                         ' Nothing, reading Name throws and the outer Catch leaves
                                         ' the method before any file is written.
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
 
                                         ' The command texts start empty. Only their structure is
                                         ' created here.
-                                        mvarCommandElement = CreateElement(mvarQueryElement, "SqlCommand")
+                                        mvarCommandElement = GetDocElement(mvarQueryElement, "SqlCommand")
                                         PrepareDocElement(mvarCommandElement, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "Current", Nothing, Nothing, String.Empty)
                                     End If
@@ -155,21 +155,21 @@ Partial Public Class SolutionFile
 
                             ' MDX panels add Cube to the connection, split the command into With,
                             ' Select, From, Where and CellProperties, and carry four axes.
-                            Case ReportPanelTypeEnum.MdxQuery
+                            Case QueryTypeEnum.MDXQuery
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, "MdxQuery")
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, "MdxQuery")
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "MdxConnection")
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.Cube)
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "MdxConnection")
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.CubeName)
 
-                                        mvarCommandElement = CreateElement(mvarQueryElement, "MdxCommand")
+                                        mvarCommandElement = GetDocElement(mvarQueryElement, "MdxCommand")
                                         PrepareDocElement(mvarCommandElement, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "Current", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "With", Nothing, Nothing, String.Empty)
@@ -181,25 +181,25 @@ Partial Public Class SolutionFile
                                         ' Column and row axes each get members, functions and
                                         ' hierarchies lists. mvarAxisElement is reused for the row
                                         ' axis once the column axis is complete.
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "ColumnAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "ColumnAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "RowAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "RowAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
                                         ' Filter and measure axes are built in a single call that
                                         ' passes the axis name and "AxisMembers" together, unlike
                                         ' the column and row axes.
-                                        AddElement(mvarQueryElement, "FilterAxis", "AxisMembers")
-                                        AddElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "FilterAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
                                     End If
                                 End If
 
-                            Case ReportPanelTypeEnum.DaxQuery
+                            Case QueryTypeEnum.DAXQuery
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
@@ -207,17 +207,17 @@ Partial Public Class SolutionFile
                                         ' "DaxConnection" and "DaxCommand". XML names are
                                         ' case-sensitive, so a reader has to match this exact
                                         ' spelling.
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, "DAXQuery")
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, "DAXQuery")
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "DaxConnection")
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.Cube)
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "DaxConnection")
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.CubeName)
 
-                                        mvarCommandElement = CreateElement(mvarQueryElement, "DaxCommand")
+                                        mvarCommandElement = GetDocElement(mvarQueryElement, "DaxCommand")
                                         PrepareDocElement(mvarCommandElement, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "Current", Nothing, Nothing, String.Empty)
                                     End If
@@ -226,51 +226,51 @@ Partial Public Class SolutionFile
                             ' Web browser and report viewer panels need no data source, so they
                             ' are written even when DataSource is Nothing. The element name comes
                             ' from the class name, so renaming the class changes the file format.
-                            Case ReportPanelTypeEnum.WebBrowser
-                                mvarQueryElement = CreateElement(mvarReportPanelTypeElement, GetType(WebBrowser).Name)
+                            Case QueryTypeEnum.WebBrowser
+                                mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, GetType(WebBrowser).Name)
                                 PrepareDocElement(mvarQueryElement, Nothing, "URL", Nothing, Nothing, String.Empty)
 
-                            Case ReportPanelTypeEnum.ReportViewer
-                                mvarQueryElement = CreateElement(mvarReportPanelTypeElement, GetType(ReportViewer).Name)
+                            Case QueryTypeEnum.ReportViewer
+                                mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, GetType(ReportViewer).Name)
                                 PrepareDocElement(mvarQueryElement, Nothing, "ServerUrl", Nothing, Nothing, String.Empty)
                                 PrepareDocElement(mvarQueryElement, Nothing, "Path", Nothing, Nothing, String.Empty)
 
                             ' KPI viewers get only a connection, with no command and no axes. The
                             ' connection element reuses the "MdxConnection" name.
-                            Case ReportPanelTypeEnum.KPIViewer
+                            Case QueryTypeEnum.KPIViewer
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, GetType(KPIViewer).Name)
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, GetType(KPIViewer).Name)
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "MdxConnection")
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.Cube)
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "MdxConnection")
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.CubeName)
                                     End If
                                 End If
 
                             ' Segmentation panels use the same connection, command and axis layout
                             ' as MdxQuery, but the element is named after the SegmentationQuery
                             ' class.
-                            Case ReportPanelTypeEnum.SegmentationQuery
+                            Case QueryTypeEnum.SegmentationQuery
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, GetType(SegmentationQuery).Name)
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, GetType(SegmentationQuery).Name)
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "MdxConnection")
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.Cube)
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "MdxConnection")
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.CubeName)
 
-                                        mvarCommandElement = CreateElement(mvarQueryElement, "MdxCommand")
+                                        mvarCommandElement = GetDocElement(mvarQueryElement, "MdxCommand")
                                         PrepareDocElement(mvarCommandElement, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "Current", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "With", Nothing, Nothing, String.Empty)
@@ -279,38 +279,38 @@ Partial Public Class SolutionFile
                                         PrepareDocElement(mvarCommandElement, Nothing, "Where", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "CellProperties", Nothing, Nothing, String.Empty)
 
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "ColumnAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "ColumnAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "RowAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "RowAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
-                                        AddElement(mvarQueryElement, "FilterAxis", "AxisMembers")
-                                        AddElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "FilterAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
                                     End If
                                 End If
 
                             ' Rank quadrant panels follow the MdxQuery layout too, under an
                             ' element named after the RankQuadrantQuery class.
-                            Case ReportPanelTypeEnum.RankQuadrantQuery
+                            Case QueryTypeEnum.RankQuadrantQuery
                                 If mvarReportPanelType.DataSource IsNot Nothing Then
                                     If mvarReportPanelType.DataSource.GetType Is GetType(DataSource) Then
                                         mvarPanelDataSource = CType(mvarReportPanelType.DataSource, DataSource)
-                                        mvarQueryElement = CreateElement(mvarReportPanelTypeElement, GetType(RankQuadrantQuery).Name)
+                                        mvarQueryElement = GetDocElement(mvarReportPanelTypeElement, GetType(RankQuadrantQuery).Name)
 
-                                        mvarConnectionElement = CreateElement(mvarQueryElement, "MdxConnection")
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.Name)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.ID.ToString)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.Server)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.Database)
-                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.Cube)
+                                        mvarConnectionElement = GetDocElement(mvarQueryElement, "MdxConnection")
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Solution", Nothing, Nothing, mvarPanelDataSource.Solution.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSource", Nothing, Nothing, mvarPanelDataSource.DisplayName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "DataSourceID", Nothing, Nothing, mvarPanelDataSource.DataSourceID)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Server", Nothing, Nothing, mvarPanelDataSource.ServerName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Database", Nothing, Nothing, mvarPanelDataSource.DatabaseName)
+                                        PrepareDocElement(mvarConnectionElement, Nothing, "Cube", Nothing, Nothing, mvarPanelDataSource.CubeName)
 
-                                        mvarCommandElement = CreateElement(mvarQueryElement, "MdxCommand")
+                                        mvarCommandElement = GetDocElement(mvarQueryElement, "MdxCommand")
                                         PrepareDocElement(mvarCommandElement, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "Current", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "With", Nothing, Nothing, String.Empty)
@@ -319,18 +319,18 @@ Partial Public Class SolutionFile
                                         PrepareDocElement(mvarCommandElement, Nothing, "Where", Nothing, Nothing, String.Empty)
                                         PrepareDocElement(mvarCommandElement, Nothing, "CellProperties", Nothing, Nothing, String.Empty)
 
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "ColumnAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "ColumnAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
-                                        mvarAxisElement = CreateElement(mvarQueryElement, "RowAxis")
-                                        AddElement(mvarAxisElement, "AxisMembers")
-                                        AddElement(mvarAxisElement, "AxisFunctions")
-                                        AddElement(mvarAxisElement, "AxisHierarchies")
+                                        mvarAxisElement = GetDocElement(mvarQueryElement, "RowAxis")
+                                        PrepareDocElement(mvarAxisElement, "AxisMembers")
+                                        PrepareDocElement(mvarAxisElement, "AxisFunctions")
+                                        PrepareDocElement(mvarAxisElement, "AxisHierarchies")
 
-                                        AddElement(mvarQueryElement, "FilterAxis", "AxisMembers")
-                                        AddElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "FilterAxis", "AxisMembers")
+                                        PrepareDocElement(mvarQueryElement, "MeasureAxis", "AxisMembers")
                                     End If
                                 End If
                         End Select
@@ -340,11 +340,11 @@ Partial Public Class SolutionFile
 
             ' The LinkedParameters element is always created, even when there are no parameters to
             ' put in it.
-            mvarLinkedParametersElement = CreateElement(mvarRootElement, GetType(LinkedParameters).Name)
+            mvarLinkedParametersElement = GetDocElement(mvarRootElement, GetType(LinkedParameters).Name)
 
             If MyLinkedParameters IsNot Nothing AndAlso MyLinkedParameters.Count > 0 Then
                 For Each mvarLinkedParameter In MyLinkedParameters
-                    mvarLinkedParameterElement = CreateElement(mvarLinkedParametersElement, GetType(LinkedParameter).Name)
+                    mvarLinkedParameterElement = GetDocElement(mvarLinkedParametersElement, GetType(LinkedParameter).Name)
 
                     ' Only the parameter ID is stored.
                     PrepareDocElement(mvarLinkedParameterElement, Nothing, "ID", Nothing, Nothing, mvarLinkedParameter.ID.ToString)
@@ -353,10 +353,10 @@ Partial Public Class SolutionFile
                     ' not walked. The nested element is created only when at least one child
                     ' exists.
                     If mvarLinkedParameter.LinkedParameters IsNot Nothing AndAlso mvarLinkedParameter.LinkedParameters.Count > 0 Then
-                        mvarLinkedParametersType = CreateElement(mvarLinkedParameterElement, GetType(LinkedParameters).Name)
+                        mvarLinkedParametersType = GetDocElement(mvarLinkedParameterElement, GetType(LinkedParameters).Name)
 
                         For Each mvarChildLinkedParameter In mvarLinkedParameter.LinkedParameters
-                            mvarLinkedParameterType = CreateElement(mvarLinkedParametersType, GetType(LinkedParameter).Name)
+                            mvarLinkedParameterType = GetDocElement(mvarLinkedParametersType, GetType(LinkedParameter).Name)
                             PrepareDocElement(mvarLinkedParameterType, Nothing, "ID", Nothing, Nothing, mvarChildLinkedParameter.ID.ToString)
                         Next
                     End If
@@ -383,19 +383,19 @@ Partial Public Class SolutionFile
             ' first saved.
             Dim myObjFileInfo As New FileInfo(MyFileName)
 
-            RegisterFileInfoNoSave(myObjFileInfo)
+            InitialiseRepository(myObjFileInfo)
 
-            ' The usage-token step saves the whole document to MyFileName a second time, replacing
-            ' the first write. From here on mvarRootElement holds the token element, not the root.
-            If EnableUsageToken Then
-                mvarRootElement = GetUsageToken()
+            ' The designer step saves the whole document to MyFileName a second time, replacing
+            ' the first write. From here on mvarRootElement holds the Root node.
+            If IsDesignerSolution Then
+                mvarRootElement = RootNode
                 If Not mvarRootElement Is Nothing Then
-                    ' Me.Name is stamped into the token, not the empty Name element written above.
-                    ChangeAttributeValue(mvarRootElement, "Name", Me.Name)
+                    ' Me.Name is stamped on the Root node, not the empty Name element written above.
+                    mvarRootElement.SetAttribute("Name", Me.Name)
                     mvarDocument.Save(MyFileName)
                 End If
-                ' DisposeUsageToken runs whether or not a token element was returned.
-                DisposeUsageToken()
+                ' The document is read again whether or not a Root node was found.
+                InitialiseDocument()
             End If
         Catch myException As Exception
         End Try

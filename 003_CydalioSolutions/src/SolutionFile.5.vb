@@ -49,39 +49,39 @@ Partial Public Class SolutionFile
 
             ' MyClass calls this class's own PrepareDocElement even if a derived class
             ' overrides it.
-            Dim xmlReportSheets As XmlElement = MyClass.PrepareDocElement(xmlEle, "ReportSheets")
+            Dim xmlReportSheets As XmlElement = Me.GetDocElement(xmlEle, "ReportSheets")
             For Each RST As ReportSheetType In MyReportSheetTypes
 
-                Dim xmlReportSheet As XmlElement = MyClass.PrepareDocElement(xmlReportSheets, "ReportSheet")
+                Dim xmlReportSheet As XmlElement = Me.GetDocElement(xmlReportSheets, "ReportSheet")
 
-                Me.PrepareDocElement(xmlReportSheet, Nothing, "Name", Nothing, Nothing, RST.Name)
+                Me.PrepareDocElement(xmlReportSheet, Nothing, "Name", Nothing, Nothing, RST.Text)
                 Me.PrepareDocElement(xmlReportSheet, Nothing, "ID", Nothing, Nothing, RST.ID)
                 Me.PrepareDocElement(xmlReportSheet, Nothing, "Type", Nothing, Nothing, RST.Type.ToString)
                 Me.PrepareDocElement(xmlReportSheet, Nothing, "Direction", Nothing, Nothing, RST.Direction.ToString)
 
-                Dim xmlReportGroups As XmlElement = MyClass.PrepareDocElement(xmlReportSheet, "ReportGroups")
+                Dim xmlReportGroups As XmlElement = Me.GetDocElement(xmlReportSheet, "ReportGroups")
                 For Each RGT As ReportGroupType In RST.ReportGroupTypes
-                    Dim xmlReportGroup As XmlElement = MyClass.PrepareDocElement(xmlReportGroups, "ReportGroup")
+                    Dim xmlReportGroup As XmlElement = Me.GetDocElement(xmlReportGroups, "ReportGroup")
 
-                    Me.PrepareDocElement(xmlReportGroup, Nothing, "Name", Nothing, Nothing, RGT.Name)
+                    Me.PrepareDocElement(xmlReportGroup, Nothing, "Name", Nothing, Nothing, RGT.ID)
                     Me.PrepareDocElement(xmlReportGroup, Nothing, "Lag", Nothing, Nothing, RGT.Lag)
 
-                    Dim xmlReportPanels As XmlElement = MyClass.PrepareDocElement(xmlReportGroup, "ReportPanels")
+                    Dim xmlReportPanels As XmlElement = Me.GetDocElement(xmlReportGroup, "ReportPanels")
                     For Each RPT As ReportPanelType In RGT.ReportPanelTypes
-                        Dim xmlReportPanel As XmlElement = MyClass.PrepareDocElement(xmlReportPanels, "ReportPanel")
+                        Dim xmlReportPanel As XmlElement = Me.GetDocElement(xmlReportPanels, "ReportPanel")
 
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Name", Nothing, Nothing, RPT.Name)
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Name", Nothing, Nothing, RPT.Text)
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "ID", Nothing, Nothing, RPT.ID)
                         ' PanelID holds UniquePanelID, which is kept separately from ID.
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "PanelID", Nothing, Nothing, RPT.UniquePanelID)
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "PanelID", Nothing, Nothing, RPT.PanelID)
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "Type", Nothing, Nothing, RPT.Type.ToString)
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, RPT.Usage.ToString)
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, RPT.QueryUsageMode.ToString)
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "Lag", Nothing, Nothing, RPT.Lag)
 
                         ' Panel types not listed here get only the common fields above, with
                         ' no type-specific node.
                         Select Case RPT.Type
-                            Case ReportPanelTypeEnum.DAXQuery
+                            Case QueryTypeEnum.DAXQuery
 
                                 If Not RPT.DataSource Is Nothing Then
                                     ' This is an exact type match. An object of a type derived
@@ -92,19 +92,19 @@ Partial Public Class SolutionFile
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
 
                                         Dim DQ As DataSource = CType(RPT.DataSource, DataSource)
-                                        Dim xmlDAXQuery As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, "DAXQuery")
+                                        Dim xmlDAXQuery As XmlElement = Me.GetDocElement(xmlReportPanel, "DAXQuery")
 
-                                        Dim daxConnection As XmlElement = MyClass.PrepareDocElement(xmlDAXQuery, "DaxConnection")
+                                        Dim daxConnection As XmlElement = Me.GetDocElement(xmlDAXQuery, "DaxConnection")
                                         ' File must not be Nothing here. Otherwise the rebuild
                                         ' stops in the Catch before the file is saved.
-                                        Me.PrepareDocElement(daxConnection, Nothing, "Solution", Nothing, Nothing, DQ.File.Name)
-                                        Me.PrepareDocElement(daxConnection, Nothing, "DataSource", Nothing, Nothing, DQ.ID)
+                                        Me.PrepareDocElement(daxConnection, Nothing, "Solution", Nothing, Nothing, DQ.Solution.DisplayName)
+                                        Me.PrepareDocElement(daxConnection, Nothing, "DataSource", Nothing, Nothing, DQ.DisplayName)
                                         Me.PrepareDocElement(daxConnection, Nothing, "DataSourceID", Nothing, Nothing, DQ.DataSourceID)
-                                        Me.PrepareDocElement(daxConnection, Nothing, "Server", Nothing, Nothing, DQ.Server)
-                                        Me.PrepareDocElement(daxConnection, Nothing, "Database", Nothing, Nothing, DQ.Database)
-                                        Me.PrepareDocElement(daxConnection, Nothing, "Cube", Nothing, Nothing, DQ.Cube)
+                                        Me.PrepareDocElement(daxConnection, Nothing, "Server", Nothing, Nothing, DQ.ServerName)
+                                        Me.PrepareDocElement(daxConnection, Nothing, "Database", Nothing, Nothing, DQ.DatabaseName)
+                                        Me.PrepareDocElement(daxConnection, Nothing, "Cube", Nothing, Nothing, DQ.CubeName)
 
-                                        Dim daxCommand As XmlElement = MyClass.PrepareDocElement(xmlDAXQuery, "DaxCommand")
+                                        Dim daxCommand As XmlElement = Me.GetDocElement(xmlDAXQuery, "DaxCommand")
                                         ' The command text is always written empty. The
                                         ' document is rebuilt from scratch, so no earlier
                                         ' query text is carried into the new file.
@@ -114,23 +114,23 @@ Partial Public Class SolutionFile
                                     End If
                                 End If
 
-                            Case ReportPanelTypeEnum.MdxQuery
+                            Case QueryTypeEnum.MDXQuery
 
                                 If Not RPT.DataSource Is Nothing Then
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
 
                                         Dim MQ As DataSource = CType(RPT.DataSource, DataSource)
-                                        Dim xmlMDXQuery As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, "MdxQuery")
-                                        Dim xmlMDXConnection As XmlElement = MyClass.PrepareDocElement(xmlMDXQuery, "MdxConnection")
+                                        Dim xmlMDXQuery As XmlElement = Me.GetDocElement(xmlReportPanel, "MdxQuery")
+                                        Dim xmlMDXConnection As XmlElement = Me.GetDocElement(xmlMDXQuery, "MdxConnection")
 
-                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Solution", Nothing, Nothing, MQ.File.Name)
-                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "DataSource", Nothing, Nothing, MQ.ID)
+                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Solution", Nothing, Nothing, MQ.Solution.DisplayName)
+                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "DataSource", Nothing, Nothing, MQ.DisplayName)
                                         Me.PrepareDocElement(xmlMDXConnection, Nothing, "DataSourceID", Nothing, Nothing, MQ.DataSourceID)
-                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Server", Nothing, Nothing, MQ.Server)
-                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Database", Nothing, Nothing, MQ.Database)
-                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Cube", Nothing, Nothing, MQ.Cube)
+                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Server", Nothing, Nothing, MQ.ServerName)
+                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Database", Nothing, Nothing, MQ.DatabaseName)
+                                        Me.PrepareDocElement(xmlMDXConnection, Nothing, "Cube", Nothing, Nothing, MQ.CubeName)
 
-                                        Dim xmlMDXCommand As XmlElement = MyClass.PrepareDocElement(xmlMDXQuery, "MdxCommand")
+                                        Dim xmlMDXCommand As XmlElement = Me.GetDocElement(xmlMDXQuery, "MdxCommand")
 
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Current", Nothing, Nothing, String.Empty)
@@ -142,25 +142,25 @@ Partial Public Class SolutionFile
 
                                         ' The column and row axes each get members, functions
                                         ' and hierarchies, in that order.
-                                        Dim xmlColumnAxis As XmlElement = MyClass.PrepareDocElement(xmlMDXQuery, "ColumnAxis")
-                                        Call BuildAxis(xmlColumnAxis, "AxisMembers")
-                                        Call BuildAxis(xmlColumnAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlColumnAxis, "AxisHierarchies")
+                                        Dim xmlColumnAxis As XmlElement = Me.GetDocElement(xmlMDXQuery, "ColumnAxis")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisHierarchies")
 
-                                        Dim xmlRowAxis As XmlElement = MyClass.PrepareDocElement(xmlMDXQuery, "RowAxis")
-                                        Call BuildAxis(xmlRowAxis, "AxisMembers")
-                                        Call BuildAxis(xmlRowAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlRowAxis, "AxisHierarchies")
+                                        Dim xmlRowAxis As XmlElement = Me.GetDocElement(xmlMDXQuery, "RowAxis")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisHierarchies")
 
                                         ' The filter and measure axes get only a member list,
                                         ' built by the three-argument overload.
-                                        Call BuildAxis(xmlMDXQuery, "FilterAxis", "AxisMembers")
-                                        Call BuildAxis(xmlMDXQuery, "MeasureAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlMDXQuery, "FilterAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlMDXQuery, "MeasureAxis", "AxisMembers")
 
                                     End If
                                 End If
 
-                            Case ReportPanelTypeEnum.KPIViewer
+                            Case QueryTypeEnum.KPIViewer
 
                                 If Not RPT.DataSource Is Nothing Then
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
@@ -169,53 +169,53 @@ Partial Public Class SolutionFile
                                         ' A KPI viewer stores only its connection, with no
                                         ' command or axes. Its connection element is named
                                         ' MdxConnection, like the other cube-based panels.
-                                        Dim xmlKPIViewer As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, GetType(KPIViewer).ToXmlTagName)
-                                        Dim xmlKPIConnection As XmlElement = MyClass.PrepareDocElement(xmlKPIViewer, "MdxConnection")
+                                        Dim xmlKPIViewer As XmlElement = Me.GetDocElement(xmlReportPanel, GetType(KPIViewer).Name)
+                                        Dim xmlKPIConnection As XmlElement = Me.GetDocElement(xmlKPIViewer, "MdxConnection")
 
-                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Solution", Nothing, Nothing, KQ.File.Name)
-                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "DataSource", Nothing, Nothing, KQ.ID)
+                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Solution", Nothing, Nothing, KQ.Solution.DisplayName)
+                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "DataSource", Nothing, Nothing, KQ.DisplayName)
                                         Me.PrepareDocElement(xmlKPIConnection, Nothing, "DataSourceID", Nothing, Nothing, KQ.DataSourceID)
-                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Server", Nothing, Nothing, KQ.Server)
-                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Database", Nothing, Nothing, KQ.Database)
-                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Cube", Nothing, Nothing, KQ.Cube)
+                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Server", Nothing, Nothing, KQ.ServerName)
+                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Database", Nothing, Nothing, KQ.DatabaseName)
+                                        Me.PrepareDocElement(xmlKPIConnection, Nothing, "Cube", Nothing, Nothing, KQ.CubeName)
 
                                     End If
                                 End If
 
                             ' Web browser and report viewer panels are written whether or not
                             ' a data source is set. Their values are always empty.
-                            Case ReportPanelTypeEnum.WebBrowser
+                            Case QueryTypeEnum.WebBrowser
 
-                                Dim xmlWebBrowser As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, GetType(WebBrowser).ToXmlTagName)
+                                Dim xmlWebBrowser As XmlElement = Me.GetDocElement(xmlReportPanel, GetType(WebBrowser).Name)
 
                                 Me.PrepareDocElement(xmlWebBrowser, Nothing, "URL", Nothing, Nothing, String.Empty)
 
-                            Case ReportPanelTypeEnum.ReportViewer
+                            Case QueryTypeEnum.ReportViewer
 
-                                Dim xmlReportViewer As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, GetType(ReportViewer).ToXmlTagName)
+                                Dim xmlReportViewer As XmlElement = Me.GetDocElement(xmlReportPanel, GetType(ReportViewer).Name)
 
                                 Me.PrepareDocElement(xmlReportViewer, Nothing, "ServerUrl", Nothing, Nothing, String.Empty)
                                 Me.PrepareDocElement(xmlReportViewer, Nothing, "Path", Nothing, Nothing, String.Empty)
 
-                            Case ReportPanelTypeEnum.SqlQuery
+                            Case QueryTypeEnum.MSSQLQuery
 
                                 If Not RPT.DataSource Is Nothing Then
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
 
                                         Dim SQ As DataSource = CType(RPT.DataSource, DataSource)
-                                        Dim xmlSqlQuery As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, "SqlQuery")
+                                        Dim xmlSqlQuery As XmlElement = Me.GetDocElement(xmlReportPanel, "SqlQuery")
 
                                         ' Unlike the cube-based panels, the SQL connection has
                                         ' no Cube element.
-                                        Dim xmlSqlConnection As XmlElement = MyClass.PrepareDocElement(xmlSqlQuery, "SqlConnection")
+                                        Dim xmlSqlConnection As XmlElement = Me.GetDocElement(xmlSqlQuery, "SqlConnection")
 
-                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Solution", Nothing, Nothing, SQ.File.Name)
-                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "DataSource", Nothing, Nothing, SQ.ID)
+                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Solution", Nothing, Nothing, SQ.Solution.DisplayName)
+                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "DataSource", Nothing, Nothing, SQ.DisplayName)
                                         Me.PrepareDocElement(xmlSqlConnection, Nothing, "DataSourceID", Nothing, Nothing, SQ.DataSourceID)
-                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Server", Nothing, Nothing, SQ.Server)
-                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Database", Nothing, Nothing, SQ.Database)
+                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Server", Nothing, Nothing, SQ.ServerName)
+                                        Me.PrepareDocElement(xmlSqlConnection, Nothing, "Database", Nothing, Nothing, SQ.DatabaseName)
 
-                                        Dim xmlSqlCommand As XmlElement = MyClass.PrepareDocElement(xmlSqlQuery, "SqlCommand")
+                                        Dim xmlSqlCommand As XmlElement = Me.GetDocElement(xmlSqlQuery, "SqlCommand")
 
                                         Me.PrepareDocElement(xmlSqlCommand, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlSqlCommand, Nothing, "Current", Nothing, Nothing, String.Empty)
@@ -223,7 +223,7 @@ Partial Public Class SolutionFile
                                     End If
                                 End If
 
-                            Case ReportPanelTypeEnum.SegmentationQuery
+                            Case QueryTypeEnum.SegmentationQuery
 
                                 ' Segmentation and rank quadrant panels are written with the
                                 ' same layout as an MDX query: connection, command parts and
@@ -232,18 +232,18 @@ Partial Public Class SolutionFile
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
 
                                         Dim MySegmentationSource As DataSource = CType(RPT.DataSource, DataSource)
-                                        Dim xmlSegmentationQuery As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, GetType(SegmentationQuery).ToXmlTagName)
+                                        Dim xmlSegmentationQuery As XmlElement = Me.GetDocElement(xmlReportPanel, GetType(SegmentationQuery).Name)
 
-                                        Dim MySegmentationConnection As XmlElement = MyClass.PrepareDocElement(xmlSegmentationQuery, "MdxConnection")
+                                        Dim MySegmentationConnection As XmlElement = Me.GetDocElement(xmlSegmentationQuery, "MdxConnection")
 
-                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Solution", Nothing, Nothing, MySegmentationSource.File.Name)
-                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "DataSource", Nothing, Nothing, MySegmentationSource.ID)
+                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Solution", Nothing, Nothing, MySegmentationSource.Solution.DisplayName)
+                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "DataSource", Nothing, Nothing, MySegmentationSource.DisplayName)
                                         Me.PrepareDocElement(MySegmentationConnection, Nothing, "DataSourceID", Nothing, Nothing, MySegmentationSource.DataSourceID)
-                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Server", Nothing, Nothing, MySegmentationSource.Server)
-                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Database", Nothing, Nothing, MySegmentationSource.Database)
-                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Cube", Nothing, Nothing, MySegmentationSource.Cube)
+                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Server", Nothing, Nothing, MySegmentationSource.ServerName)
+                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Database", Nothing, Nothing, MySegmentationSource.DatabaseName)
+                                        Me.PrepareDocElement(MySegmentationConnection, Nothing, "Cube", Nothing, Nothing, MySegmentationSource.CubeName)
 
-                                        Dim xmlMDXCommand As XmlElement = MyClass.PrepareDocElement(xmlSegmentationQuery, "MdxCommand")
+                                        Dim xmlMDXCommand As XmlElement = Me.GetDocElement(xmlSegmentationQuery, "MdxCommand")
 
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Current", Nothing, Nothing, String.Empty)
@@ -253,40 +253,40 @@ Partial Public Class SolutionFile
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Where", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "CellProperties", Nothing, Nothing, String.Empty)
 
-                                        Dim xmlColumnAxis As XmlElement = MyClass.PrepareDocElement(xmlSegmentationQuery, "ColumnAxis")
-                                        Call BuildAxis(xmlColumnAxis, "AxisMembers")
-                                        Call BuildAxis(xmlColumnAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlColumnAxis, "AxisHierarchies")
+                                        Dim xmlColumnAxis As XmlElement = Me.GetDocElement(xmlSegmentationQuery, "ColumnAxis")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisHierarchies")
 
-                                        Dim xmlRowAxis As XmlElement = MyClass.PrepareDocElement(xmlSegmentationQuery, "RowAxis")
-                                        Call BuildAxis(xmlRowAxis, "AxisMembers")
-                                        Call BuildAxis(xmlRowAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlRowAxis, "AxisHierarchies")
+                                        Dim xmlRowAxis As XmlElement = Me.GetDocElement(xmlSegmentationQuery, "RowAxis")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisHierarchies")
 
-                                        Call BuildAxis(xmlSegmentationQuery, "FilterAxis", "AxisMembers")
-                                        Call BuildAxis(xmlSegmentationQuery, "MeasureAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlSegmentationQuery, "FilterAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlSegmentationQuery, "MeasureAxis", "AxisMembers")
 
                                     End If
                                 End If
 
-                            Case ReportPanelTypeEnum.RankQuadrantQuery
+                            Case QueryTypeEnum.RankQuadrantQuery
 
                                 If Not RPT.DataSource Is Nothing Then
                                     If RPT.DataSource.GetType Is GetType(DataSource) Then
 
                                         Dim MyRankQuadrantSource As DataSource = CType(RPT.DataSource, DataSource)
-                                        Dim xmlRankQuadrantQuery As XmlElement = MyClass.PrepareDocElement(xmlReportPanel, GetType(RankQuadrantQuery).ToXmlTagName)
+                                        Dim xmlRankQuadrantQuery As XmlElement = Me.GetDocElement(xmlReportPanel, GetType(RankQuadrantQuery).Name)
 
-                                        Dim MyRankQuadrantConnection As XmlElement = MyClass.PrepareDocElement(xmlRankQuadrantQuery, "MdxConnection")
+                                        Dim MyRankQuadrantConnection As XmlElement = Me.GetDocElement(xmlRankQuadrantQuery, "MdxConnection")
 
-                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Solution", Nothing, Nothing, MyRankQuadrantSource.File.Name)
-                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "DataSource", Nothing, Nothing, MyRankQuadrantSource.ID)
+                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Solution", Nothing, Nothing, MyRankQuadrantSource.Solution.DisplayName)
+                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "DataSource", Nothing, Nothing, MyRankQuadrantSource.DisplayName)
                                         Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "DataSourceID", Nothing, Nothing, MyRankQuadrantSource.DataSourceID)
-                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Server", Nothing, Nothing, MyRankQuadrantSource.Server)
-                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Database", Nothing, Nothing, MyRankQuadrantSource.Database)
-                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Cube", Nothing, Nothing, MyRankQuadrantSource.Cube)
+                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Server", Nothing, Nothing, MyRankQuadrantSource.ServerName)
+                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Database", Nothing, Nothing, MyRankQuadrantSource.DatabaseName)
+                                        Me.PrepareDocElement(MyRankQuadrantConnection, Nothing, "Cube", Nothing, Nothing, MyRankQuadrantSource.CubeName)
 
-                                        Dim xmlMDXCommand As XmlElement = MyClass.PrepareDocElement(xmlRankQuadrantQuery, "MdxCommand")
+                                        Dim xmlMDXCommand As XmlElement = Me.GetDocElement(xmlRankQuadrantQuery, "MdxCommand")
 
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Original", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Current", Nothing, Nothing, String.Empty)
@@ -296,18 +296,18 @@ Partial Public Class SolutionFile
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "Where", Nothing, Nothing, String.Empty)
                                         Me.PrepareDocElement(xmlMDXCommand, Nothing, "CellProperties", Nothing, Nothing, String.Empty)
 
-                                        Dim xmlColumnAxis As XmlElement = MyClass.PrepareDocElement(xmlRankQuadrantQuery, "ColumnAxis")
-                                        Call BuildAxis(xmlColumnAxis, "AxisMembers")
-                                        Call BuildAxis(xmlColumnAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlColumnAxis, "AxisHierarchies")
+                                        Dim xmlColumnAxis As XmlElement = Me.GetDocElement(xmlRankQuadrantQuery, "ColumnAxis")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlColumnAxis, "AxisHierarchies")
 
-                                        Dim xmlRowAxis As XmlElement = MyClass.PrepareDocElement(xmlRankQuadrantQuery, "RowAxis")
-                                        Call BuildAxis(xmlRowAxis, "AxisMembers")
-                                        Call BuildAxis(xmlRowAxis, "AxisFunctions")
-                                        Call BuildAxis(xmlRowAxis, "AxisHierarchies")
+                                        Dim xmlRowAxis As XmlElement = Me.GetDocElement(xmlRankQuadrantQuery, "RowAxis")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisMembers")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisFunctions")
+                                        Call PrepareDocElement(xmlRowAxis, "AxisHierarchies")
 
-                                        Call BuildAxis(xmlRankQuadrantQuery, "FilterAxis", "AxisMembers")
-                                        Call BuildAxis(xmlRankQuadrantQuery, "MeasureAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlRankQuadrantQuery, "FilterAxis", "AxisMembers")
+                                        Call PrepareDocElement(xmlRankQuadrantQuery, "MeasureAxis", "AxisMembers")
 
                                     End If
                                 End If
@@ -324,11 +324,11 @@ Partial Public Class SolutionFile
 
             ' The parameters element is always written, even when MyLinkedParameters is
             ' Nothing or empty.
-            Dim xmlParameters As XmlElement = MyClass.PrepareDocElement(xmlEle, GetType(LinkedParameters).ToXmlTagName)
+            Dim xmlParameters As XmlElement = Me.GetDocElement(xmlEle, GetType(LinkedParameters).Name)
 
             If (Not MyLinkedParameters Is Nothing) AndAlso (MyLinkedParameters.Count > 0) Then
                 For Each LPT As LinkedParameter In MyLinkedParameters
-                    Dim xmlParameter As XmlElement = MyClass.PrepareDocElement(xmlParameters, GetType(LinkedParameter).ToXmlTagName)
+                    Dim xmlParameter As XmlElement = Me.GetDocElement(xmlParameters, GetType(LinkedParameter).Name)
 
                     Me.PrepareDocElement(xmlParameter, Nothing, "ID", Nothing, Nothing, LPT.ID)
 
@@ -336,9 +336,9 @@ Partial Public Class SolutionFile
                     If (Not LPT.LinkedParameters Is Nothing) AndAlso (LPT.LinkedParameters.Count > 0) Then
                         ' Only one level of nesting is written. Parameters linked below a
                         ' child are not saved.
-                        Dim xmlChildParameters As XmlElement = MyClass.PrepareDocElement(xmlParameter, GetType(LinkedParameters).ToXmlTagName)
+                        Dim xmlChildParameters As XmlElement = Me.GetDocElement(xmlParameter, GetType(LinkedParameters).Name)
                         For Each xChild As LinkedParameter In LPT.LinkedParameters
-                            Dim xmlChildParameter As XmlElement = MyClass.PrepareDocElement(xmlChildParameters, GetType(LinkedParameter).ToXmlTagName)
+                            Dim xmlChildParameter As XmlElement = Me.GetDocElement(xmlChildParameters, GetType(LinkedParameter).Name)
                             Me.PrepareDocElement(xmlChildParameter, Nothing, "ID", Nothing, Nothing, xChild.ID)
                         Next
                     End If
@@ -365,14 +365,14 @@ Partial Public Class SolutionFile
             ' saved.
             Dim fiSolution As New FileInfo(Me.FullName)
 
-            Me.SolutionFileInfo = fiSolution
+            InitialiseRepository(fiSolution)
 
             If Me.IsDesignerSolution Then
 
                 ' The Name attribute goes on whatever element RootElement returns. If that is
                 ' Nothing, the second save is skipped and the file keeps the output of the
                 ' first save.
-                xmlEle = Me.RootElement
+                xmlEle = Me.RootNode
                 If Not (xmlEle Is Nothing) Then
                     xmlEle.SetAttribute("Name", Me.Name)
                     ' Save with a path uses the declaration's UTF-16 encoding. So a designer
@@ -385,7 +385,7 @@ Partial Public Class SolutionFile
                 ' before this call remains in them.
                 Me.ReportSheets.Clear()
                 Me.LinkedParameters.Clear()
-                Call Me.LoadDocument()
+                Call Me.InitialiseDocument()
 
             End If
 

@@ -396,4 +396,7 @@ Partial Public Class SolutionFile
         End Set
     End Property
 
+    ' A report file the designer writes; it is saved again with its name on the Root node and read back.
+    Friend Property IsDesignerSolution() As Boolean
+
 End Class
