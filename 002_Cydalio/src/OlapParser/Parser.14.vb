@@ -28,11 +28,8 @@ Partial Public Class Parser
 		MyMdxCommand = String.Empty
 		MyString = String.Empty
 
-		'prepare dimension
-		PrepareHierarchies(Me.ParserHierarchies)
 		' Both results are reset before the early returns, so a False return leaves the select
 		' text empty and the filter member list empty.
-		Me.ResetFilter()
 
 		Me.mvarSelectMdx = String.Empty
 		Me.mvarParserFilterMembers = New ParserFilterMembers()
@@ -68,10 +65,10 @@ Partial Public Class Parser
 					Else
 						ReDim Preserve MyDimensionMembers(UBound(MyDimensionMembers) + 1)
 					End If
-					MyDimensionMembers(UBound(MyDimensionMembers)) = MyMember.Name
+					MyDimensionMembers(UBound(MyDimensionMembers)) = MyMember.UniqueName
 					' Only the last member's alias is kept, and it is used only when the hierarchy
 					' has exactly one member.
-					MyAlias = MyMember.AliasName
+					MyAlias = MyMember.Caption
 				Next
 				'set filter
 				MyBooleanGlobal1 = (MyDimensionMembers IsNot Nothing) AndAlso (MyDimensionMembers.Length > 0)
@@ -186,15 +183,15 @@ Partial Public Class Parser
 		MyBoolean = (Me.ParserFilterMembers IsNot Nothing) AndAlso (Me.ParserFilterMembers.Count > 0)
 		If MyBoolean Then
 			For Each MyFilterMember In Me.ParserFilterMembers
-				MyBooleanLoop = MyFilterMember._NotExists()
+				MyBooleanLoop = MyFilterMember.IsMultiMember
 
 				If MyBooleanLoop Then
-					MyString = MyString & MyFilterMember.MdxCommand & " |"
+					MyString = MyString & MyFilterMember.Expression & " |"
 				End If
 			Next
 		End If
 
-		If Not (Me.ParserMeasures Is Nothing) AndAlso (Me.ParserMeasures.Count > 0) Then
+		If Not (Me.ParserObjects Is Nothing) AndAlso (Me.ParserObjects.Count > 0) Then
 			MyBooleanLoop = True
 		Else
 			MyBooleanLoop = False
@@ -227,10 +224,10 @@ Partial Public Class Parser
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
 			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
 				For Each MyMember As ParserMember In MyDimension.ParserMembers
-					MyBooleanLoop = Not String.Equals(MyMember.Expression(), String.Empty)
+					MyBooleanLoop = Not String.Equals(MyMember.WithMemberExpression, String.Empty)
 
 					If MyBooleanLoop Then
-						MyString = MyString + MyMember.Expression()
+						MyString = MyString + MyMember.WithMemberExpression
 					End If
 				Next
 			End If
@@ -249,10 +246,10 @@ Partial Public Class Parser
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
 			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
 				For Each MyMember As ParserMember In MyDimension.ParserMembers
-					MyBoolean = Not String.Equals(MyMember.With(), String.Empty)
+					MyBoolean = Not String.Equals(MyMember.WithExpression, String.Empty)
 
 					If MyBoolean Then
-						MyString = MyString + MyMember.With()
+						MyString = MyString + MyMember.WithExpression
 					End If
 				Next
 			End If
@@ -261,10 +258,10 @@ Partial Public Class Parser
 		For Each MyDimension As ParserHierarchy In Me.ParserHierarchies
 			If (MyDimension IsNot Nothing) AndAlso (MyDimension.ParserMembers IsNot Nothing) AndAlso (MyDimension.ParserMembers.Count > 0) Then
 				For Each MyMember As ParserMember In MyDimension.ParserMembers
-					MyBoolean = Not String.Equals(MyMember.SubExpression(), String.Empty)
+					MyBoolean = Not String.Equals(MyMember.WithSetExpression, String.Empty)
 
 					If MyBoolean Then
-						MyString = MyString + MyMember.SubExpression()
+						MyString = MyString + MyMember.WithSetExpression
 					End If
 				Next
 			End If

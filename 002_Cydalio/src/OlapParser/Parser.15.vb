@@ -7,6 +7,11 @@ Namespace OlapParser
 #Region "=== GetSumTopBotoomMdx() ==="
         ' Returns the set with the total of each hierarchy and adds
         ' the needed calculated members to the WITH section
+        ' The top/bottom function, its measure and expression that the total sets are built for.
+        Public Property TopBottomFunction As String
+        Public Property TopBottomMeasure As String
+        Public Property TopBottomExpression As String
+
         Private Function GetSumTopBottomMdx() As String
             Dim strReturn, strMdx, strWithMdx As String
             Dim colValues As CVStrings
@@ -18,14 +23,14 @@ Namespace OlapParser
             Dim lngIdx, lngNext, lngHierCount, lngCount As Integer
 
             If String.IsNullOrEmpty(TopBottomFunction) Then Return String.Empty
-            If Hierarchies.Count <= 0 Then Return String.Empty
+            If ParserHierarchies.Count <= 0 Then Return String.Empty
             If String.IsNullOrEmpty(TopBottomMeasure) Then Return String.Empty
 
             ' Only one hierarchy that has its own total: nothing to compute
-            lngHierCount = Hierarchies.Count
+            lngHierCount = ParserHierarchies.Count
             If lngHierCount = 1 Then
                 ' A single aggregatable hierarchy needs no calculated total, so no set is built.
-                If Hierarchies(0).Hierarchy.IsAggregatable Then Return String.Empty
+                If ParserHierarchies(0).Hierarchy.IsAggregatable Then Return String.Empty
             End If
 
             colValues = New CVStrings
@@ -33,7 +38,7 @@ Namespace OlapParser
             strMdx = ""
 
             ' Get the total member of each hierarchy
-            For Each udtHier In Hierarchies
+            For Each udtHier In ParserHierarchies
                 strMember = ""
                 strFormula = ""
                 If udtHier.Hierarchy.IsAggregatable Then
@@ -53,7 +58,7 @@ Namespace OlapParser
                     strFormula = strFormula & "'|"
                     ' The 2000 server gets Sum over Generate, while other servers aggregate the
                     ' extracted hierarchy of the top/bottom set.
-                    If udtHier.Hierarchy.Connection.ServerType = Cydalio.Connectors.Olap.OlapServerType.MSOLAPServer_2000 Then
+                    If udtHier.Hierarchy.Server.ServerType = Cydalio.Connectors.Olap.OlapServerType.MSOLAPServer_2000 Then
                         strFormula = strFormula & "Sum(Generate(SET_|,{DIMENSION_|.CurrentMember}))"
                     Else
                         strFormula = strFormula & "Aggregate(Extract(SET_|,DIMENSION_|))"
@@ -62,7 +67,7 @@ Namespace OlapParser
                     ' Replaces every occurrence, case-sensitively, so both placeholders may appear
                     ' more than once in the formula.
                     strFormula = Replace(strFormula, "DIMENSION_|", udtHier.Name, 1, -1, CompareMethod.Binary)
-                    strFormula = Replace(strFormula, "SET_|", TopBottomSetName, 1, -1, CompareMethod.Binary)
+                    strFormula = Replace(strFormula, "SET_|", WithSetUniqueName, 1, -1, CompareMethod.Binary)
                     strWithMdx = strWithMdx & "MEMBER|" & strMember & "|AS|" & strFormula
                 End If
             Next

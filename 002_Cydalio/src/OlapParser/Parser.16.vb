@@ -82,7 +82,7 @@ Namespace OlapParser
                     ' DIMENSION_| is replaced before SET_| so that placeholder text inside the set
                     ' expression is never substituted.
                     M = Replace(M, "DIMENSION_|", PH.UniqueName)
-                    M = Replace(M, "SET_|", Me.TopBottomSetExpression)
+                    M = Replace(M, "SET_|", Me.SetExpression)
 
                     TopBottomMembers = New String(4) {}
                     TopBottomMembers(0) = WithMembers

@@ -40,6 +40,13 @@ Partial Public Class Hierarchy
             SetProperty("ServerHierarchy", value.GetType, value)
         End Set
     End Property
+    ' A hierarchy with an All member aggregates its members by itself.
+    Public ReadOnly Property IsAggregatable() As Boolean
+        Get
+            Return Not String.IsNullOrEmpty(Me.AllMember)
+        End Get
+    End Property
+
     Public Property AllMember() As String Implements IHierarchy.AllMember
         Get
             Dim mvarProperty As OlapProperty
