@@ -22,9 +22,9 @@ Partial Public Class SolutionFile
 
     Public ReadOnly Property ID As String Implements IBaseObject.ID
         Get
-            ' Falls back to the document's name while IsNew reports the ID as unset; the first
+            ' Falls back to the document's name while the ID is unset; the first
             ' result is then cached.
-            If (IsNew(Me.mvarID)) Then
+            If (String.IsNullOrEmpty(Me.mvarID)) Then
                 Me.mvarID = Me.Document.Name
             End If
 
@@ -48,7 +48,7 @@ Partial Public Class SolutionFile
         Get
             ' An unset comment is replaced by String.Empty. The setter ignores the value, so
             ' this is the only value the field receives here.
-            If (IsNew(Me.mvarComments)) Then
+            If (String.IsNullOrEmpty(Me.mvarComments)) Then
                 Me.mvarComments = String.Empty
             End If
 
@@ -93,7 +93,7 @@ Partial Public Class SolutionFile
             Else
                 ' The element name is the leaf of the LinkedParameters class name, so renaming
                 ' that class changes which node is read.
-                Return Me.RootNode.SelectSingleNode(GetClassNameLeaf(GetType(LinkedParameters)))
+                Return Me.RootNode.SelectSingleNode(GetType(LinkedParameters).Name)
             End If
         End Get
     End Property
@@ -120,14 +120,14 @@ Partial Public Class SolutionFile
                         For Each oXmlNode As XmlNode In oParameterSetReportSheets
                             ' Only children named after the ReportSheet class leaf become
                             ' sheets; other children are skipped.
-                            If (oXmlNode.Name = GetClassNameLeaf(GetType(ReportSheet))) Then
+                            If (oXmlNode.Name = GetType(ReportSheet).Name) Then
                                 Dim oReportSheet As ReportSheet
 
                                 oReportSheet = New ReportSheet(Me, oXmlNode)
 
                                 ' Sheets that report themselves not alive are left out of the
                                 ' list.
-                                If (oReportSheet.IsAlive) Then
+                                If (oReportSheet.IsValid) Then
                                     Me.mvarReportSheets.Add(oReportSheet)
                                 End If
                             End If
@@ -166,7 +166,7 @@ Partial Public Class SolutionFile
 
                     If ((Not (oParameterSetLinkedParameters Is Nothing)) AndAlso (oParameterSetLinkedParameters.ChildNodes.Count > 0)) Then
                         For Each oXmlParameterSetNode In oParameterSetLinkedParameters
-                            If (oXmlParameterSetNode.Name = GetClassNameLeaf(GetType(LinkedParameter))) Then
+                            If (oXmlParameterSetNode.Name = GetType(LinkedParameter).Name) Then
                                 If ((Not (oXmlParameterSetNode Is Nothing)) AndAlso (oXmlParameterSetNode.ChildNodes.Count > 0)) Then
                                     oLinkedParameter = New LinkedParameter(String.Empty)
 
@@ -174,21 +174,21 @@ Partial Public Class SolutionFile
                                         sTagName = CStr(oXmlParameterNode.Name)
 
                                         If (sTagName = "ID") Then
-                                            oLinkedParameter.ID = oXmlParameterNode.DataOf
-                                        ElseIf (sTagName = GetClassNameLeaf(GetType(LinkedParameters))) Then
+                                            oLinkedParameter.ID = XMLHelper.ParseCDataSection(oXmlParameterNode)
+                                        ElseIf (sTagName = GetType(LinkedParameters).Name) Then
                                             If (oXmlParameterNode.ChildNodes.Count > 0) Then
-                                                oXmlNodeList = oXmlParameterNode.SelectNodes(GetClassNameLeaf(GetType(LinkedParameter)))
+                                                oXmlNodeList = oXmlParameterNode.SelectNodes(GetType(LinkedParameter).Name)
 
                                                 If (Not (oXmlNodeList Is Nothing)) Then
                                                     Dim oLinkedParametersNode As XmlNode
 
                                                     For Each oLinkedParametersNode In oXmlNodeList
-                                                        If ((oLinkedParametersNode.Name = GetClassNameLeaf(GetType(LinkedParameter))) AndAlso (oLinkedParametersNode.ChildNodes.Count > 0)) Then
+                                                        If ((oLinkedParametersNode.Name = GetType(LinkedParameter).Name) AndAlso (oLinkedParametersNode.ChildNodes.Count > 0)) Then
                                                             For Each oParameterNode As XmlNode In oLinkedParametersNode
                                                                 ' Nested links keep only their ID; a nested entry
                                                                 ' without a set ID adds nothing.
-                                                                If ((oParameterNode.Name = "ID") AndAlso (Not IsNew(oParameterNode.DataOf))) Then
-                                                                    oLinkedParameter.LinkedParameters.Add(New LinkedParameter(oParameterNode.DataOf))
+                                                                If ((oParameterNode.Name = "ID") AndAlso (Not String.IsNullOrEmpty(XMLHelper.ParseCDataSection(oParameterNode)))) Then
+                                                                    oLinkedParameter.LinkedParameters.Add(New LinkedParameter(XMLHelper.ParseCDataSection(oParameterNode)))
                                                                 End If
                                                             Next
                                                         End If
@@ -200,7 +200,7 @@ Partial Public Class SolutionFile
 
                                     ' A linked parameter whose ID element is missing or unset
                                     ' is dropped, even if it carries nested links.
-                                    If (Not IsNew(oLinkedParameter.ID)) Then
+                                    If (Not String.IsNullOrEmpty(oLinkedParameter.ID)) Then
                                         Me.mvarLinkedParameters.Add(oLinkedParameter)
                                     End If
                                 End If
@@ -273,7 +273,7 @@ Partial Public Class SolutionFile
 
         oMemberDescription = Nothing
 
-        bHasElements = ((Not (MyMemberElement Is Nothing)) AndAlso (Not IsNew(MyMemberElement.InnerXml)))
+        bHasElements = ((Not (MyMemberElement Is Nothing)) AndAlso (Not String.IsNullOrEmpty(MyMemberElement.InnerXml)))
 
         If (bHasElements) Then
             ' The member element's markup is copied as text, so later changes to

@@ -21,7 +21,7 @@ Partial Public Class SolutionFile
         ' A Nothing parent keeps the previous location, so FullName is rebuilt from the old
         ' folder.
         If mvarParent IsNot Nothing Then
-            mvarLocation = mvarParent.Location
+            mvarLocation = mvarParent.DisplayLocation
         End If
 
         ' mvarExtension is joined straight onto the name, so it must carry its own leading
@@ -99,16 +99,16 @@ Partial Public Class SolutionFile
                 For Each MyReportGroupType In MyReportSheetType.ReportGroupTypes
                     If Not MyReportGroupType.ReportPanelTypes Is Nothing AndAlso MyReportGroupType.ReportPanelTypes.Count > 0 Then
                         For Each MyReportPanelType In MyReportGroupType.ReportPanelTypes
-                            If Not MyReportPanelType.Panel Is Nothing Then
+                            If Not MyReportPanelType.Tag Is Nothing Then
                                 ' This is an exact type test, so panels of a type derived from
                                 ' ReportPanel are skipped and keep their old data source.
-                                If Not MyReportPanelType.Panel Is Nothing AndAlso MyReportPanelType.Panel.GetType Is GetType(Cydalio.ReportingServices.ReportPanel) Then
-                                    MyReportPanel = CType(MyReportPanelType.Panel, Cydalio.ReportingServices.ReportPanel)
+                                If Not MyReportPanelType.Tag Is Nothing AndAlso MyReportPanelType.Tag.GetType Is GetType(ReportPanel) Then
+                                    MyReportPanel = CType(MyReportPanelType.Tag, ReportPanel)
                                     If MyReportPanel.DataSource IsNot Nothing Then
                                         ' Compare the DataSource ID
-                                        If String.Equals(MyReportPanel.DataSource.ID, MyDataSource.ID) Then
+                                        If String.Equals(MyReportPanel.DataSource.DataSourceID, MyDataSource.DataSourceID) Then
                                             ' Found it.
-                                            MyReportPanel.DataSource = MyDataSource
+                                            MyReportPanelType.DataSource = MyDataSource
                                             MyChanged = True
                                         End If
                                     End If
@@ -124,8 +124,9 @@ Partial Public Class SolutionFile
                 ' If no sheets are loaded, nothing is revalidated and the current validity
                 ' stays as it was.
                 If Not mvarReportSheets Is Nothing AndAlso mvarReportSheets.Count > 0 Then
-                    ' need to validate the solutionfile
-                    mvarReportSheets.Validate()
+                    ' The file is written again with the new data source and its sheets read back.
+                    ReCreateDocument(MyReportSheetTypes, Me.LinkedParameters, Me.Comments, Me.AllowCascading)
+                    mvarReportSheets.Clear()
                     ' Validity is cleared after validation and restored only if ReportSheets
                     ' still returns at least one sheet. A file whose sheets all drop out is
                     ' left invalid.
@@ -187,25 +188,25 @@ Partial Public Class SolutionFile
             PrepareDocElement(MyXmlRootElement, Nothing, "Description", vbNullString, vbNullString, System.String.Empty)
             PrepareDocElement(MyXmlRootElement, Nothing, "Comments", vbNullString, vbNullString, System.String.Empty)
 
-            MyReportSheetsElement = MakeXmlChild(MyXmlRootElement, "ReportSheets")
-            MyReportSheetElement = MakeXmlChild(MyReportSheetsElement, "ReportSheet")
+            MyReportSheetsElement = GetDocElement(MyXmlRootElement, "ReportSheets")
+            MyReportSheetElement = GetDocElement(MyReportSheetsElement, "ReportSheet")
             PrepareDocElement(MyReportSheetElement, Nothing, "Name", vbNullString, vbNullString, "Sheet 1")
             ' Sheet, panel and PanelID each get a fresh ID on every call, so two new files
             ' never share IDs.
-            PrepareDocElement(MyReportSheetElement, Nothing, "ID", vbNullString, vbNullString, CreateID(False, True))
+            PrepareDocElement(MyReportSheetElement, Nothing, "ID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
             PrepareDocElement(MyReportSheetElement, Nothing, "Type", vbNullString, vbNullString, Cydalio.Solutions.ReportSheetTypeEnum.SingleReport.ToString)
             PrepareDocElement(MyReportSheetElement, Nothing, "Direction", vbNullString, vbNullString, Cydalio.Solutions.PanelDirection.Vertical.ToString)
-            MyReportGroupsElement = MakeXmlChild(MyReportSheetElement, "ReportGroups")
-            MyReportGroupElement = MakeXmlChild(MyReportGroupsElement, "ReportGroup")
+            MyReportGroupsElement = GetDocElement(MyReportSheetElement, "ReportGroups")
+            MyReportGroupElement = GetDocElement(MyReportGroupsElement, "ReportGroup")
             PrepareDocElement(MyReportGroupElement, Nothing, "Name", vbNullString, vbNullString, "Group 1")
             PrepareDocElement(MyReportGroupElement, Nothing, "Lag", vbNullString, vbNullString, "0")
-            MyReportPanelsElement = MakeXmlChild(MyReportGroupElement, "ReportPanels")
-            MyReportPanelElement = MakeXmlChild(MyReportPanelsElement, "ReportPanel")
+            MyReportPanelsElement = GetDocElement(MyReportGroupElement, "ReportPanels")
+            MyReportPanelElement = GetDocElement(MyReportPanelsElement, "ReportPanel")
             PrepareDocElement(MyReportPanelElement, Nothing, "Name", vbNullString, vbNullString, "Panel 1")
-            PrepareDocElement(MyReportPanelElement, Nothing, "ID", vbNullString, vbNullString, CreateID(False, True))
-            PrepareDocElement(MyReportPanelElement, Nothing, "PanelID", vbNullString, vbNullString, CreateID(False, True))
-            PrepareDocElement(MyReportPanelElement, Nothing, "Type", vbNullString, vbNullString, Cydalio.OlapServer.QueryTypeEnum.MDXQuery.ToString)
-            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, Cydalio.OlapServer.QueryUsageMode.Pivot.ToString)
+            PrepareDocElement(MyReportPanelElement, Nothing, "ID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
+            PrepareDocElement(MyReportPanelElement, Nothing, "PanelID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
+            PrepareDocElement(MyReportPanelElement, Nothing, "Type", vbNullString, vbNullString, Cydalio.Solutions.QueryTypeEnum.MDXQuery.ToString)
+            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, Cydalio.Solutions.QueryUsageMode.Pivot.ToString)
 
             PrepareDocElement(MyReportPanelElement, Nothing, "Lag", vbNullString, vbNullString, "0")
 
@@ -229,7 +230,7 @@ Partial Public Class SolutionFile
             Me.InitialiseRepository(MyFileInfo)
 
             If Me.IsValid Then
-                MySolutionFileElement = Me.DocumentFile
+                MySolutionFileElement = Me.RootNode
                 If Not MySolutionFileElement Is Nothing Then
                     ' need to change the name in the file contents.
                     ' because I'm making this name the same as the file about to be saved.
@@ -238,9 +239,9 @@ Partial Public Class SolutionFile
                     ' taken from the file on disk.
                     mvarDocument.Save(MyFileName)
                 End If
-                ' SaveCompleted runs only for a valid file, even when there was no
-                ' DocumentFile element to update.
-                Me.SaveCompleted()
+                ' The file is read again only when valid, even when there was no
+                ' Root node to update.
+                Me.InitialiseDocument()
             End If
             ' tell the property end of the document and it can serialise the rest of the document.
 

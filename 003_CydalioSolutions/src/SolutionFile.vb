@@ -138,7 +138,7 @@ Partial Public Class SolutionFile
             mySubTool = Replace(mySubTool, "@PropertyName", "@Solution")
             ' Me.Solution goes through the parent folder, so this tooltip needs a parent folder to
             ' be set.
-            mySubTool = Replace(mySubTool, "@PropertyValue", Me.Solution.Name)
+            mySubTool = Replace(mySubTool, "@PropertyValue", Me.Solution.DisplayName)
             myTool &= mySubTool
             mySubTool = "<tr><td><parm>@PropertyName</parm></td><td><b><parm>@PropertyValue</parm></b></td></tr>"
             mySubTool = Replace(mySubTool, "@PropertyName", "@Location")
@@ -159,8 +159,8 @@ Partial Public Class SolutionFile
             If myRoot Then
                 myResult = Global.Cydalio.Solutions.PanelDirection.Horizontal
             Else
-                myDirection = CStr(Me.SolutionFolder.GetItem("Direction"))
-                ' myRoot is reused here to mean that the folder has a Direction value.
+                myDirection = XMLHelper.ParseCDataSection(Me.RootNode, "Direction")
+                ' myRoot is reused here to mean that the file has a Direction value.
                 myRoot = Not String.IsNullOrEmpty(myDirection)
 
                 If myRoot Then
@@ -249,14 +249,14 @@ Partial Public Class SolutionFile
 
                 For Each myNode As XmlNode In myRoot.ChildNodes
                     Select Case myNode.Name
-                        Case "Name" : Dim myName As String = CStr(myRoot.GetItem("Name"))
-                        Case "Description" : Dim myDescription As String = CStr(myRoot.GetItem("Description"))
-                        Case "Comments" : mvarComments = CStr(myRoot.GetItem("Comments"))
+                        Case "Name" : Dim myName As String = CStr(XMLHelper.ParseCDataSection(myRoot, "Name"))
+                        Case "Description" : Dim myDescription As String = CStr(XMLHelper.ParseCDataSection(myRoot, "Description"))
+                        Case "Comments" : mvarComments = CStr(XMLHelper.ParseCDataSection(myRoot, "Comments"))
                         ' A value that cannot be converted to Boolean falls back to False instead
                         ' of failing the load.
                         Case "AllowCascading"
                             Try
-                                mvarAllowCascading = CBool(myRoot.GetItem("AllowCascading"))
+                                mvarAllowCascading = CBool(XMLHelper.ParseCDataSection(myRoot, "AllowCascading"))
                             Catch ex As Exception
                                 mvarAllowCascading = False
                             End Try
@@ -286,16 +286,16 @@ Partial Public Class SolutionFile
 
                     ' Each level is copied into a separate type tree. Sheets without groups and
                     ' groups without panels are still added, just empty.
-                    myReportSheetType.SelectionIncludesAll = myReportSheet.IncludesAll
-                    myReportSheetType.SelectionMode = myReportSheet.IsMultipleSelection
-                    myReportSheetType.AutoAdvance = myReportSheet.AutoAdvance
+                    myReportSheetType.ID = myReportSheet.ID
+                    myReportSheetType.Type = myReportSheet.Type
+                    myReportSheetType.Direction = myReportSheet.Direction
 
                     myOK = myReportSheet.ReportGroups.Count > 0
 
                     If myOK Then
                         For Each myReportGroup As ReportGroup In myReportSheet.ReportGroups
                             Dim myReportGroupType As New ReportGroupType(myReportGroup.Name)
-                            myReportGroupType.UseDefault = myReportGroup.UseDefault
+                            myReportGroupType.Lag = myReportGroup.Lag
 
                             myOK = myReportGroup.ReportPanels.Count > 0
 
@@ -303,15 +303,12 @@ Partial Public Class SolutionFile
 
                                 For Each myReportPanel As ReportPanel In myReportGroup.ReportPanels
                                     ' Every panel type is created in Pivot usage mode.
-                                    Dim myReportPanelType As New ReportPanelType(myReportPanel.ID, myReportPanel, myReportPanel.TextBefore, QueryUsageMode.Pivot)
-                                    ' Parent is copied only when it is non-empty, so an empty
-                                    ' parent keeps the type's own default.
-                                    myOK = Not String.IsNullOrEmpty(CStr(myReportPanel.Parent))
-
-                                    If myOK Then
-                                        myReportPanelType.Parent = CStr(myReportPanel.Parent)
-                                    End If
-                                    myReportPanelType.TextAfter = myReportPanel.TextAfter
+                                    Dim myReportPanelType As New ReportPanelType(myReportPanel.FileType, myReportPanel, myReportPanel.Name, QueryUsageMode.Pivot)
+                                    ' The panel keeps its IDs, lag and data source when the file is written again.
+                                    myReportPanelType.ID = myReportPanel.ID
+                                    myReportPanelType.PanelID = myReportPanel.PanelID
+                                    myReportPanelType.Lag = myReportPanel.Lag
+                                    myReportPanelType.DataSource = myReportPanel.DataSource
 
                                     myReportGroupType.ReportPanelTypes.Add(myReportPanelType)
                                 Next
@@ -337,7 +334,7 @@ Partial Public Class SolutionFile
 
     Public ReadOnly Property SolutionClient() As SolutionClient
         Get
-            Return CType(Me.SolutionFolder.SolutionClient, SolutionClient)
+            Return CType(Me.SolutionFolder.Solution.SolutionClient, SolutionClient)
         End Get
     End Property
 
@@ -398,5 +395,27 @@ Partial Public Class SolutionFile
 
     ' A report file the designer writes; it is saved again with its name on the Root node and read back.
     Friend Property IsDesignerSolution() As Boolean
+
+    ' True when no other process holds the file, so it may be written.
+    Private Function GetExclusiveDocumentAccess() As Boolean
+        Try
+            Using MyStream As New FileStream(mvarFullName, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None)
+            End Using
+            Return True
+        Catch ex As IOException
+            Return False
+        End Try
+    End Function
+
+    ' True when the file is there and holds a report file's Root element.
+    Private Function ValidDocument(ByVal MyFileName As String) As Boolean
+        Try
+            Dim MyDocument As New XmlDocument()
+            MyDocument.Load(MyFileName)
+            Return MyDocument.SelectSingleNode("Root") IsNot Nothing
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
 End Class
