@@ -18,7 +18,7 @@ Partial Public Class SolutionClient
     ByVal myServerName As String, ByVal myDatabaseName As String, ByVal myCubeName As String)
 
         'this may be all kinds of objects; take care!!!
-        Dim myServers As SolutionServers = Me.Solution.Servers
+        Dim myServers As SolutionServers = Me.SolutionObjectsClient.SolutionServers
         If myServers Is Nothing Then Exit Sub
         If myServers.Count <= 0 Then Exit Sub
 
@@ -53,7 +53,7 @@ Partial Public Class SolutionClient
                                         myMember.FolderName = SolutionObject.DisplayFolder.Name
                                         ' Save runs inside the loop, once for each server entry
                                         ' whose name matches.
-                                        Call Me.Solution.Save()
+                                        Call Me.SolutionObjectsClient.SaveDocument()
                                     End If
                                 End If
 
@@ -64,7 +64,7 @@ Partial Public Class SolutionClient
                                     Dim mySet As SolutionSet = myHierarchy.Sets(SolutionObject.UniqueName)
                                     If mySet IsNot Nothing Then
                                         mySet.Expression = SolutionObject.Expression
-                                        Call Me.Solution.Save()
+                                        Call Me.SolutionObjectsClient.SaveDocument()
                                     End If
                                 End If
 
@@ -76,7 +76,7 @@ Partial Public Class SolutionClient
                                 If myParentCube IsNot Nothing Then
                                     Dim myMeasureGroup As SolutionMeasureGroup = myParentCube.MeasureGroups(SolutionObject.UniqueName)
                                     If myMeasureGroup IsNot Nothing Then
-                                        Call Me.Solution.Save()
+                                        Call Me.SolutionObjectsClient.SaveDocument()
                                     End If
                                 End If
 
@@ -91,7 +91,7 @@ Partial Public Class SolutionClient
                                             myMeasure.Caption = SolutionObject.Caption
                                             myMeasure.FormatString = SolutionObject.FormatString
                                             myMeasure.DisplayFolder = SolutionObject.DisplayFolder
-                                            Call Me.Solution.Save()
+                                            Call Me.SolutionObjectsClient.SaveDocument()
                                         End If
                                     End If
                                 End If
@@ -104,7 +104,7 @@ Partial Public Class SolutionClient
                                 If myParentCube IsNot Nothing Then
                                     Dim myNamedSetGroup As SolutionNamedSetGroup = myParentCube.NamedSetGroups(SolutionObject.UniqueName)
                                     If myNamedSetGroup IsNot Nothing Then
-                                        Call Me.Solution.Save()
+                                        Call Me.SolutionObjectsClient.SaveDocument()
                                     End If
                                 End If
 
@@ -118,7 +118,7 @@ Partial Public Class SolutionClient
                                         If myNamedSet IsNot Nothing Then
                                             myNamedSet.Expression = SolutionObject.Expression
                                             myNamedSet.Caption = SolutionObject.Caption
-                                            Call Me.Solution.Save()
+                                            Call Me.SolutionObjectsClient.SaveDocument()
                                         End If
                                     End If
                                 End If

@@ -56,7 +56,7 @@ Partial Public Class SolutionClient
                 SolMember.ParentUniqueName = CalcMember.ParentMember.UniqueName
                 SolHierarchy.Members.Add(SolMember)
                 ' Each call saves at most once, right after the single Add.
-                Me.Solution.Save()
+                Me.SolutionObjectsClient.SaveDocument()
             End If
 
             '------------------
@@ -68,7 +68,7 @@ Partial Public Class SolutionClient
                 SolSet = New SolutionSet(SetHierarchy, CalcSet.ID)
                 SolSet.Expression = CalcSet.Expression
                 SetHierarchy.Sets.Add(SolSet)
-                Me.Solution.Save()
+                Me.SolutionObjectsClient.SaveDocument()
             End If
 
             '------------------
@@ -79,7 +79,7 @@ Partial Public Class SolutionClient
             If MeasureGroupCube IsNot Nothing Then
                 SolMeasureGroup = New SolutionMeasureGroup(MeasureGroupCube, OlapMeasureGroup.ID)
                 MeasureGroupCube.MeasureGroups.Add(SolMeasureGroup)
-                Me.Solution.Save()
+                Me.SolutionObjectsClient.SaveDocument()
             End If
 
             '------------------
@@ -97,7 +97,7 @@ Partial Public Class SolutionClient
                     SolMeasure.Caption = OlapMeasure.Caption
                     SolMeasure.FormatString = OlapMeasure.FormatString
                     MeasureParentGroup.Measures.Add(SolMeasure)
-                    Me.Solution.Save()
+                    Me.SolutionObjectsClient.SaveDocument()
                 End If
             End If
 
@@ -109,7 +109,7 @@ Partial Public Class SolutionClient
             If NamedSetGroupCube IsNot Nothing Then
                 SolNamedSetGroup = New SolutionNamedSetGroup(NamedSetGroupCube, OlapNamedSetGroup.ID)
                 NamedSetGroupCube.NamedSetGroups.Add(SolNamedSetGroup)
-                Me.Solution.Save()
+                Me.SolutionObjectsClient.SaveDocument()
             End If
 
             '------------------
@@ -126,7 +126,7 @@ Partial Public Class SolutionClient
                     SolNamedSet.Caption = OlapNamedSet.Caption
                     SolNamedSet.Expression = OlapNamedSet.Expression
                     NamedSetParentGroup.NamedSets.Add(SolNamedSet)
-                    Me.Solution.Save()
+                    Me.SolutionObjectsClient.SaveDocument()
                 End If
             End If
 

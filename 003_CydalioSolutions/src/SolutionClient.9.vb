@@ -47,7 +47,7 @@ Partial Public Class SolutionClient
         Dim MyNamedSetParentGroup As SolutionNamedSetGroup
         Dim MyNamedSet1 As SolutionNamedSet
 
-        MyServers = Me.Solution.Servers
+        MyServers = Me.SolutionObjectsClient.SolutionServers
         ' These early exits also skip RegisteredObjectsEvent, so listeners hear nothing when
         ' the solution has no servers.
         If MyServers Is Nothing Then Exit Sub
@@ -79,7 +79,7 @@ Partial Public Class SolutionClient
                         If MyMember IsNot Nothing Then
                             MyHierarchy.Members.Remove(MyMember)
                             ' The model is saved only when something was actually removed.
-                            Me.Solution.Save()
+                            Me.SolutionObjectsClient.SaveDocument()
                         End If
                     End If
 
@@ -91,7 +91,7 @@ Partial Public Class SolutionClient
                         MySet = MySetHierarchy.Sets.Item(MyCalculatedSet.Name)
                         If MySet IsNot Nothing Then
                             MySetHierarchy.Sets.Remove(MySet)
-                            Me.Solution.Save()
+                            Me.SolutionObjectsClient.SaveDocument()
                         End If
                     End If
 
@@ -105,7 +105,7 @@ Partial Public Class SolutionClient
                         MyMeasureGroup1 = MyMeasureGroupCube.MeasureGroups.Item(MyMeasureGroup.Name)
                         If MyMeasureGroup1 IsNot Nothing Then
                             MyMeasureGroupCube.MeasureGroups.Remove(MyMeasureGroup1)
-                            Me.Solution.Save()
+                            Me.SolutionObjectsClient.SaveDocument()
                         End If
                     End If
 
@@ -121,7 +121,7 @@ Partial Public Class SolutionClient
                             MyMeasure1 = MyMeasureParentGroup.Measures.Item(MyMeasure.Name)
                             If MyMeasure1 IsNot Nothing Then
                                 MyMeasureParentGroup.Measures.Remove(MyMeasure1)
-                                Me.Solution.Save()
+                                Me.SolutionObjectsClient.SaveDocument()
                             End If
                         End If
                     End If
@@ -135,7 +135,7 @@ Partial Public Class SolutionClient
                         MyNamedSetGroup1 = MyNamedSetGroupCube.NamedSetGroups.Item(MyNamedSetGroup.Name)
                         If MyNamedSetGroup1 IsNot Nothing Then
                             MyNamedSetGroupCube.NamedSetGroups.Remove(MyNamedSetGroup1)
-                            Me.Solution.Save()
+                            Me.SolutionObjectsClient.SaveDocument()
                         End If
                     End If
 
@@ -151,7 +151,7 @@ Partial Public Class SolutionClient
                             MyNamedSet1 = MyNamedSetParentGroup.NamedSets.Item(MyNamedSet.Name)
                             If MyNamedSet1 IsNot Nothing Then
                                 MyNamedSetParentGroup.NamedSets.Remove(MyNamedSet1)
-                                Me.Solution.Save()
+                                Me.SolutionObjectsClient.SaveDocument()
                             End If
                         End If
                     End If
