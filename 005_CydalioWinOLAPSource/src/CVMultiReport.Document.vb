@@ -10,14 +10,14 @@ Partial Public MustInherit Class CVMultiReport
     Public MustOverride ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList16
     Public MustOverride ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList24
     Public MustOverride ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList32
-    Public MustOverride ReadOnly Property CurrentSheet() As CVReportSheet
+    Public MustOverride ReadOnly Property CurrentSheet() As CVReportSheet Implements IBaseDocument.CurrentSheet
     Public MustOverride ReadOnly Property SolutionPivotStyle() As Cydalio.Solutions.SolutionPivotStyle
     Public MustOverride ReadOnly Property PivotGraphSettings() As Cydalio.Common.Graph.PivotGraphSettings
     Default Public MustOverride ReadOnly Property PivotGraphSetting(ByVal MyGraphType As Cydalio.Solutions.CurrentMemberGraphType) As Cydalio.Common.Graph.PivotGraphSetting
-    Public MustOverride Property AllowCascading As Boolean
+    Public MustOverride Property AllowCascading As Boolean Implements IBaseDocument.AllowCascading
     Public MustOverride Function GetReportSheetTypes() As Cydalio.Solutions.ReportSheetTypes
     Public MustOverride Function AddSheet(ByVal MyReportSheet As Cydalio.Solutions.ReportSheetType, Optional ByVal MyShow As Boolean = False) As CVReportSheet
-    Public MustOverride Sub DuplicateSheet()
+    Public MustOverride Sub DuplicateSheet() Implements IBaseDocument.DuplicateSheet
     Public MustOverride Function DeleteSheet(ByRef MyCurrentSheet As CVReportSheet) As Boolean
     Public MustOverride Function DeleteActiveSheet() As Boolean
     Public MustOverride Function DeleteNonActiveSheets() As Boolean
@@ -25,9 +25,9 @@ Partial Public MustInherit Class CVMultiReport
     Public MustOverride Sub ExecuteParameters()
     Public MustOverride Sub RefreshAll()
     Public MustOverride Sub NewSnapShot(Optional ByVal IsPage As Boolean = True)
-    Public MustOverride Sub NewWindow()
-    Public MustOverride Sub Save()
-    Public MustOverride Sub Save(ByRef MySource As Cydalio.Solutions.SolutionFile)
+    Public MustOverride Sub NewWindow() Implements IBaseDocument.NewWindow
+    Public MustOverride Sub Save() Implements IBaseDocument.Save
+    Public MustOverride Sub Save(ByRef MySource As Cydalio.Solutions.SolutionFile) Implements IBaseDocument.Save
     Public MustOverride Sub CloseDocument()
     Public MustOverride Sub Print()
     Public MustOverride Sub PrintDocument()

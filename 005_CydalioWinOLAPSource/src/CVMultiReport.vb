@@ -402,7 +402,7 @@ Public MustInherit Class CVMultiReport
     ''' that is exactly PivotTable, or derives from it through another class, is not counted. True
     ''' needs at least two such tables.
     ''' </summary>
-    Public Function IsMultiPivotTablePresent() As Boolean
+    Public Function IsMultiPivotTablePresent() As Boolean Implements IBaseDocument.IsMultiPivotTablePresent
         Dim MyCount As Integer = 0
         Dim MyData As New ParserFilterMembers
         Dim MyReportSheet As CVReportSheet
@@ -433,7 +433,7 @@ Public MustInherit Class CVMultiReport
     ''' Pushes the same filters to every pivot table in every sheet and passes MyReplace through
     ''' unchanged. A null or empty collection returns at once, so no table is touched.
     ''' </summary>
-    Public Sub AddReportFilters(ByVal MyParserObjects As ParserObjects, Optional ByVal MyReplace As Boolean = False)
+    Public Sub AddReportFilters(ByVal MyParserObjects As ParserObjects, Optional ByVal MyReplace As Boolean = False) Implements IBaseDocument.AddReportFilters
         If MyParserObjects Is Nothing OrElse MyParserObjects.Count <= 0 Then Exit Sub
         Dim MyPivotTable As PivotTable
         Dim MyReportSheet As CVReportSheet
@@ -706,7 +706,7 @@ ReplaceFilters:
     ''' Never returns Nothing: a null value that was stored reads back as an empty string. Setting
     ''' Nothing is allowed.
     ''' </summary>
-    Public Property Comments() As String
+    Public Property Comments() As String Implements IBaseDocument.Comments
         Get
             If String.IsNullOrEmpty(Me.mvarComments) Then
                 Me.mvarComments = String.Empty

@@ -19,6 +19,15 @@ Public Interface IBaseDocument
     Function GetParameter(ByVal MyID As String) As Cydalio.Solutions.PivotParameter
     ReadOnly Property IsLinkedParametersAvailable() As Boolean
     Function GetParameterQuery(ByVal MyID As String) As Cydalio.Solutions.IQuery
+    Function IsMultiPivotTablePresent() As Boolean
+    Sub AddReportFilters(ByVal MyParserObjects As Cydalio.OlapParser.ParserObjects, Optional ByVal MyReplace As Boolean = False)
+    Property Comments() As String
+    ReadOnly Property CurrentSheet() As CVReportSheet
+    Property AllowCascading As Boolean
+    Sub DuplicateSheet()
+    Sub NewWindow()
+    Sub Save()
+    Sub Save(ByRef MySource As Cydalio.Solutions.SolutionFile)
 End Interface
 
 ''' <summary>
