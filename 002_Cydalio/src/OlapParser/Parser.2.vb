@@ -14,7 +14,7 @@ Partial Public Class Parser
 
 			' The result starts with the hierarchy's own calculated sets, and parsed ones are
 			' appended after them.
-			Dim myReturn As New Cydalio.Connectors.Olap.CalculatedSets(MyParserHierarchy.GetCalculatedSets())
+			Dim myReturn As New Cydalio.Connectors.Olap.CalculatedSets(MyParserHierarchy.Hierarchy)
 
 			If mvarParserObjects Is Nothing Then Return myReturn
 			If mvarParserObjects.Count <= 0 Then Return myReturn

@@ -125,17 +125,17 @@ Partial Public Class Parser
                     ' When both start and end parallel periods exist, only the start option is
                     ' checked, and GetParallelPeriod is used. The end option matters only when
                     ' there is no start period.
-                    If MyCVTimeMember.ParallelStart.Count > 0 AndAlso MyCVTimeMember.ParallelEnd.Count > 0 Then
-                        If MyCVTimeMember.ParallelStartOption = ParallelPeriodOption.PP_Aggregate Then
-                            MyFunction = MyCVTimeMember.GetParallelPeriod()
+                    If MyCVTimeMember.CVParallelPeriods.Count > 0 AndAlso MyCVTimeMember.CVPeriodsToDates.Count > 0 Then
+                        If MyCVTimeMember.CVParallelPeriodOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.PPWithMemberExpression
                         End If
-                    ElseIf MyCVTimeMember.ParallelStart.Count > 0 Then
-                        If MyCVTimeMember.ParallelStartOption = ParallelPeriodOption.PP_Aggregate Then
-                            MyFunction = MyCVTimeMember.GetParallelPeriod()
+                    ElseIf MyCVTimeMember.CVParallelPeriods.Count > 0 Then
+                        If MyCVTimeMember.CVParallelPeriodOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.PPWithMemberExpression
                         End If
-                    ElseIf MyCVTimeMember.ParallelEnd.Count > 0 Then
-                        If MyCVTimeMember.ParallelEndOption = ParallelPeriodOption.PP_Aggregate Then
-                            MyFunction = MyCVTimeMember.GetParallelEndPeriod()
+                    ElseIf MyCVTimeMember.CVPeriodsToDates.Count > 0 Then
+                        If MyCVTimeMember.CVParallelPeriodOption = ParallelPeriodOption.PP_Aggregate Then
+                            MyFunction = MyCVTimeMember.PTDWithMemberExpression
                         End If
                     End If
                 Case ParserObjectEnum.CVMdxMember
@@ -157,7 +157,7 @@ Partial Public Class Parser
 
                         ' Global named sets get no WithExpression; only other scopes carry their
                         ' expression on the member.
-                        MySwitch = Not (MyNamedSet.ScopeType = NamedSetScopeType.Global)
+                        MySwitch = Not (MyNamedSet.SetScope = NamedSetScopeType.Global)
                         If MySwitch Then MyFunction = MyNamedSet.SetExpression
                     End If
                 Case Else
@@ -170,7 +170,7 @@ Partial Public Class Parser
 
             MyMember.Include = MyParserObject.IsValidObject
 
-            MyMember.AllowCount = IsMemberVisible
+            MyMember.Include = IsMemberVisible
             ' A null, empty or whitespace-only function leaves WithExpression unset.
             MySwitch = Not String.IsNullOrWhiteSpace(MyFunction)
 

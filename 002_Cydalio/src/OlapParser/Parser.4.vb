@@ -143,7 +143,7 @@ Namespace OlapParser
                         Dim LParserMember As ParserMember = Nothing
                         Dim LParserMemberFound As Boolean = False
 
-                        LDim = LParserObject.DimensionUniqueName
+                        LDim = LParserObject.ParserHierarchy.Dimension.UniqueName
                         LMem = LParserObject.Caption
 
                         If LParserObject.Type = ParserObjectEnum.CalculatedMember Then
@@ -158,12 +158,12 @@ Namespace OlapParser
 
                                 Select Case LMember1.Type
 
-                                    Case CalculatedMemberType.WithMemberStringExpression
+                                    Case CalculatedMemberType.Custom, CalculatedMemberType.Percent
 
                                         LMemExp = LMember1.WithMemberExpression(Nothing, "", "", mvarPivotAxisIndex)
                                         LParserMemberFound = Not String.IsNullOrEmpty(LMemExp)
 
-                                    Case CalculatedMemberType.WithMemberHierarchyMembers, CalculatedMemberType.WithMemberHierarchyMember, CalculatedMemberType.WithMemberAxisExpression
+                                    Case CalculatedMemberType.Delta, CalculatedMemberType.Growth, CalculatedMemberType.Index, CalculatedMemberType.PercentOfTotal
 
                                         If LParserHierarchy Is Nothing Then
                                         ElseIf LParserHierarchy.Hierarchy Is Nothing Then
@@ -203,9 +203,9 @@ Namespace OlapParser
                                             ' it.
                                             LCalculatedSet = LCalculatedSets.Item(LParserHierarchy.Name)
                                             If LCalculatedSet Is Nothing Then
-                                                LCalculatedSet = LParserHierarchy.AddSet(LAxisText)
+                                                LCalculatedSet = LParserHierarchy.TotalSet(LAxisText)
                                                 LCalculatedSets.Add(LCalculatedSet)
-                                                mvarWithSet = mvarWithSet & LCalculatedSet.CalculatedNamedSet
+                                                mvarWithSet = mvarWithSet & LCalculatedSet.WithMemberExpression
                                             End If
 
                                             LCalculatedSet = LCalculatedSets.Item(LParserHierarchy.Name)
@@ -222,24 +222,6 @@ Namespace OlapParser
 
                                     ' The remaining member types build no expression. Their
                                     ' objects therefore add no parser member.
-                                    Case CalculatedMemberType.WithMemberStringExpressionAddRemoveAxis
-
-
-                                    Case CalculatedMemberType.WithCalculatedMemberProperties
-
-
-                                    Case CalculatedMemberType.WithMemberUniqueName
-
-
-                                    Case CalculatedMemberType.WithMemberSaveRetrieveData
-
-
-                                    Case CalculatedMemberType.WithMemberStringExpressionValue
-
-
-                                    Case CalculatedMemberType.WithMemberParameterValue
-
-
                                 End Select
 
                             End If
@@ -256,7 +238,7 @@ Namespace OlapParser
 
                                     ' An existing member is matched by an exact, case-sensitive
                                     ' comparison of unique names.
-                                    If String.Equals(LParserMember1.ParserMemberUniqueName, LParserObject.UniqueName) Then
+                                    If String.Equals(LParserMember1.UniqueName, LParserObject.UniqueName) Then
 
                                         LParserMember = LParserMember1
                                         LParserMemberExists = True
@@ -273,10 +255,10 @@ Namespace OlapParser
                             End If
 
                             If Not String.IsNullOrEmpty(LMemExp) Then
-                                LParserMember.ParserMemberWithExpression = LMemExp
+                                LParserMember.WithMemberExpression = LMemExp
                             End If
 
-                            LParserMember.ParserMemberCalculated = LParserMemberFound
+                            LParserMember.Include = LParserMemberFound
 
                             ' A matched member is updated in place and not added again, so a
                             ' repeated object does not create duplicates.

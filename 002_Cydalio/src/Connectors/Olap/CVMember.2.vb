@@ -39,6 +39,11 @@ Namespace Connectors.Olap
             Return outList
         End Function
 
+        ' The set a sibling selection takes below the given expression: the expression itself.
+        Private Function GetMemberSet(ByVal MyInnerMdx As String) As String
+            Return MyInnerMdx & "|"
+        End Function
+
         Private Function GetUniqueName(ByVal MyMember As CVRangeMember) As String
 
             'Builds the unique name string for use in set calculations

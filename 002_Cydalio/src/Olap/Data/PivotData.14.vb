@@ -73,7 +73,7 @@ Namespace Olap.Data
                                 MyMdx = MyMdx & "WHERE|" & Me.WhereClause
                             End If
                         End If
-                        MyMdx = CleanMdx(MyMdx)
+                        MyMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyMdx)
 
                     Case PivotAxisIndex.Row
                         If Me.WithClause <> "" Then
@@ -120,7 +120,7 @@ Namespace Olap.Data
                                 MyMdx = MyMdx & "WHERE|" & Me.WhereClause
                             End If
                         End If
-                        MyMdx = CleanMdx(MyMdx)
+                        MyMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyMdx)
                 End Select
             Catch ex As Exception
             End Try
@@ -213,7 +213,7 @@ Namespace Olap.Data
                             For Each myWith In Me.PivotWithMembers
                                 ' Each member's PrefixMdx gets a leading space and a "|" marker,
                                 ' and the whole list is then wrapped as "WITH|...|".
-                                myEvaluationString = myEvaluationString & " " & myWith.PrefixMdx & "|"
+                                myEvaluationString = myEvaluationString & " " & myWith.Expression & "|"
                             Next
                         End If
 

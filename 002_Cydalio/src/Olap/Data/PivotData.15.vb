@@ -24,6 +24,13 @@ Partial Public Class PivotData
 
 #Region " Private Methods "
 
+    ' The unique names of the stored filters, which the WHERE clause takes.
+    Private ReadOnly Property IncludeFilterNames As List(Of String)
+        Get
+            Return Me.PivotFilters.Select(Function(f) f.UniqueName).ToList()
+        End Get
+    End Property
+
     Private Function GetWhereClause(ByRef MyHierarchy As Hierarchy) As String
         '*******************************************************************************
         'Purpose:      Build Where portion of query from rowfilters
@@ -37,7 +44,7 @@ Partial Public Class PivotData
         If Me.PivotFilters.Count > 0 Then
             For Each Filter As PivotFilter In Me.PivotFilters
                 ''Build where clause where field is in filter and filters is either=or'd or between 
-                If Filter.Enabled AndAlso Filter.Heirarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
+                If Filter.Heirarchy.UniqueName = MyHierarchy.UniqueName AndAlso Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
                     If WHEREString <> "" Then
                         'Add Or to WHERE clause
                         WHEREString &= " ,|"
@@ -225,7 +232,7 @@ Partial Public Class PivotData
 
         For Each Filter As PivotFilter In Me.PivotFilters
             ' Uses the same filter test as GetWhereClause, minus the hierarchy match.
-            If Filter.Enabled AndAlso Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
+            If Me.IncludeFilterNames.Contains(Filter.UniqueName) Then
                 Me.DistinctHierarchies.Add(Filter.Heirarchy.UniqueName)
             End If
         Next

@@ -56,7 +56,7 @@ Namespace Olap.Data
                     If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
                         ' Measures and ragged balanced hierarchies skip ValidateLevels.
                         If MyHierarchy.Hierarchy.Structure <> HierarchyStructureEnum.RaggedBalanced Then
-                            MyHierarchy.ValidateLevels()
+                            MyHierarchy.ArrangeLevels()
                         End If
                     End If
                     MyHierarchy.Index = MyFirstAxisHierarchyIndex
@@ -97,7 +97,7 @@ Namespace Olap.Data
                     End If
                     If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
                         If MyHierarchy.Hierarchy.Structure <> HierarchyStructureEnum.RaggedBalanced Then
-                            MyHierarchy.ValidateLevels()
+                            MyHierarchy.ArrangeLevels()
                         End If
                     End If
                     ' Hierarchy indices restart at 0 on each axis.

@@ -104,13 +104,13 @@ Partial Public Class PivotData
         Return PivotAxisIndex.AxisIndexFilter
       End If
       If Me.PivotAxes.Count > 0 Then
-        lvarFixedColumns = Me.PivotAxes(0).IsFixed
+        lvarFixedColumns = Me.PivotAxes(0).IsMeasuresDefined
       End If
       If lvarFixedColumns Then
         Return PivotAxisIndex.AxisIndexColumn
       End If
       If Me.PivotAxes.Count > 1 Then
-        lvarFixedRows = Me.PivotAxes(1).IsFixed
+        lvarFixedRows = Me.PivotAxes(1).IsMeasuresDefined
       End If
       If lvarFixedRows Then
         Return PivotAxisIndex.AxisIndexRow
@@ -140,15 +140,12 @@ Partial Public Class PivotData
   Public Sub CleanUp()
     Dim lvarError As Exception
     Try
-      If Me.Columns IsNot Nothing AndAlso Me.Columns.Count > 0 Then
-        Me.Columns.CleanUp()
-      End If
       If Me.PivotFilters IsNot Nothing AndAlso Me.PivotFilters.Count > 0 Then
-        Me.PivotFilters.CleanUp()
+        Me.PivotFilters.Clear()
       End If
       If Me.PivotAxes IsNot Nothing AndAlso Me.PivotAxes.Count > 0 Then
         For Each lvarPivotAxis As PivotAxis In Me.PivotAxes
-          lvarPivotAxis.PivotHierarchies.CleanUp()
+          lvarPivotAxis.PivotHierarchies.Clear()
         Next
       End If
     Catch ex As Exception
@@ -223,7 +220,7 @@ Partial Public Class PivotData
         If Me.PivotAxes.Count > 1 AndAlso Me.PivotAxes(1).PivotHierarchies.Count > 0 Then
           For Each lvarPivotHierarchy In Me.PivotAxes(1).PivotHierarchies
             For Each lvarPivotLevel In lvarPivotHierarchy.PivotLevels
-              lvarCount = lvarPivotLevel.DataOnlyCellCount
+              lvarCount = lvarPivotLevel.MemberCount
             Next
           Next
           If lvarCount >= 0 Then

@@ -19,7 +19,7 @@ Namespace Olap.Data
                 ' AndAlso skips indexing PivotAxes(1) when fewer than two axes exist.
                 If PivotAxes.Count > 1 AndAlso PivotAxes(1).PivotHierarchies.Count > 0 Then
                     For Each hierarchy As PivotHierarchy In PivotAxes(1).PivotHierarchies
-                        If hierarchy.VisibleFields.Count > 0 Then
+                        If hierarchy.PivotLevels.Count > 0 Then
                             Return True
                         End If
                     Next hierarchy
