@@ -95,7 +95,7 @@ Partial Public Class AdomdCube
     ''' Copies one ADOMD dimension onto the model dimension. A Nothing argument on either side
     ''' leaves everything unchanged.
     ''' </summary>
-    Friend Sub SetAdomdDefinition(ByRef myAdomdObject As Microsoft.AnalysisServices.AdomdClient.Dimension, ByRef MyDimension As Dimension)
+    Friend Overloads Sub SetAdomdDefinition(ByRef myAdomdObject As Microsoft.AnalysisServices.AdomdClient.Dimension, ByRef MyDimension As Dimension)
 
         Dim myProperty As Microsoft.AnalysisServices.AdomdClient.Property
         Dim myenumAdomdHierarchy As Microsoft.AnalysisServices.AdomdClient.HierarchyCollection.Enumerator

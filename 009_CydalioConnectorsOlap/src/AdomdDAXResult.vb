@@ -229,7 +229,7 @@ Public Class AdomdDAXResult
         End Get
     End Property
 
-    Public ReadOnly Property IsDisposed() As Boolean Implements IDataResult.IsDisposed
+    Public ReadOnly Property IsDisposed() As Boolean Implements IDataResult.IsDisposed, IMDXResult.IsDisposed
         Get
             Return mvarIsDisposed
         End Get
@@ -239,7 +239,7 @@ Public Class AdomdDAXResult
     ''' Holds the AdomdDataReader from the last successful run, or Nothing after a failure or
     ''' before the first run.
     ''' </summary>
-    Public ReadOnly Property Result() As Object Implements IResult.Result
+    Public ReadOnly Property Result() As Object Implements IResult.Result, IMDXResult.Result
         Get
             Result = mvarAdomdReader
         End Get

@@ -6,10 +6,10 @@ Public Class AdomdDatabase
     Inherits Database
 
     Private WithEvents mvarConnection As AdomdConnection
-    Public Sub New(ByRef MyServer As Server.Server)
+    Public Sub New(ByRef MyServer As Server)
         MyBase.New(MyServer)
     End Sub
-    Public Sub New(ByRef MyServer As Server.Server, ByVal MyName As String)
+    Public Sub New(ByRef MyServer As Server, ByVal MyName As String)
         MyBase.New(MyServer, MyName)
     End Sub
     Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum

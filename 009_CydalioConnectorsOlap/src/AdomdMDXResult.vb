@@ -699,7 +699,7 @@ Public Class AdomdMDXResult
     ''' Opens only a connection that already exists and is Closed. Before the first run there is
     ''' none, and nothing happens. Errors are swallowed.
     ''' </summary>
-    Public Sub OpenConnection() Implements IMDXResult.OpenConnection
+    Public Sub OpenConnection()
         Try
             Dim IsClosed As Boolean
             If Not mvarConnection Is Nothing AndAlso mvarConnection.State = Data.ConnectionState.Closed Then
@@ -718,7 +718,7 @@ Public Class AdomdMDXResult
     ''' <summary>
     ''' Closes an open connection but keeps the object, so the next run reopens it.
     ''' </summary>
-    Public Sub CloseConnection() Implements IMDXResult.CloseConnection
+    Public Sub CloseConnection()
         Try
             Dim IsOpened As Boolean
             If Not mvarConnection Is Nothing Then
