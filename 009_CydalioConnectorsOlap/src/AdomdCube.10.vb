@@ -26,7 +26,7 @@ Partial Public Class AdomdCube
 
         myMembers = New Members
         Try
-            If MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 Then
+            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 Then
                 ' Levels with properties try the cell-set read first; its result is used as-is
                 ' whenever it holds any member, and the member-collection read below runs only
                 ' when it returns none.
@@ -38,15 +38,15 @@ Partial Public Class AdomdCube
             End If
 
             myAdomdMembers = Nothing
-            If MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 Then
-                ReDim myAdomdCaptions(MyLevel.Properties.Count - 1)
-                For myCaptionIndex = 0 To MyLevel.Properties.Count - 1
+            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 Then
+                ReDim myAdomdCaptions(MyLevel.LevelProperties.Count - 1)
+                For myCaptionIndex = 0 To MyLevel.LevelProperties.Count - 1
                     myAdomdCaptions(myCaptionIndex) = ""
                     ' Property unique names are the level unique name plus the external name
                     ' in brackets; level "[Product].[Category]" with "Color" gives
                     ' "[Product].[Category].[Color]", which must match the server's property
                     ' unique name exactly.
-                    myAdomdCaptions(myCaptionIndex) &= MyLevel.UniqueName & ".[" & MyLevel.Properties(myCaptionIndex).ExternalName & "]"
+                    myAdomdCaptions(myCaptionIndex) &= MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(myCaptionIndex).ExternalName & "]"
                 Next
                 ReDim myAdomdFilters(0)
                 myAdomdFilters(0) = New AdomdClient.MemberFilter("UniqueName", "[")
@@ -65,7 +65,7 @@ Partial Public Class AdomdCube
 
             For Each myAdomdMember In myAdomdMembers
                 myMember = New Member(MyLevel)
-                myMember.AdomdMember = myAdomdMember
+                myMember.ServerMember = myAdomdMember
                 myMember.Caption = myAdomdMember.Caption
                 myMember.UniqueName = myAdomdMember.UniqueName
                 myMember.Name = myAdomdMember.Name
@@ -77,13 +77,13 @@ Partial Public Class AdomdCube
                     myMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 
-                If MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 Then
-                    For myCounter = 0 To MyLevel.Properties.Count - 1
+                If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 Then
+                    For myCounter = 0 To MyLevel.LevelProperties.Count - 1
                         myProperty = New MemberProperty(myMember)
                         myAdomdCaption = ""
                         myAdomdCaption = myAdomdCaption & MyLevel.UniqueName & "."
                         myAdomdCaption = myAdomdCaption & "["
-                        myAdomdCaption = myAdomdCaption & MyLevel.Properties(myCounter).ExternalName
+                        myAdomdCaption = myAdomdCaption & MyLevel.LevelProperties(myCounter).ExternalName
                         myAdomdCaption = myAdomdCaption & "]"
                         myProperty.UniqueName = myAdomdCaption
 
@@ -148,7 +148,7 @@ Partial Public Class AdomdCube
 
             For Each myAdomdMember In myAdomdMembers
                 myMember = New Member(MyLevel)
-                myMember.AdomdMember = myAdomdMember
+                myMember.ServerMember = myAdomdMember
                 myMember.Caption = myAdomdMember.Caption
                 myMember.UniqueName = myAdomdMember.UniqueName
                 myMember.Name = myAdomdMember.Name
@@ -158,7 +158,7 @@ Partial Public Class AdomdCube
                     myMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 
-                If MyInludeMemberProperties AndAlso MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 Then
+                If MyInludeMemberProperties AndAlso MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 Then
                     ' The measures level is never given custom properties, even when
                     ' properties are requested.
                     If myAdomdMember.MemberProperties IsNot Nothing AndAlso myAdomdMember.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
@@ -166,7 +166,7 @@ Partial Public Class AdomdCube
                             ' Only server properties whose unique name the level declares are
                             ' copied; here the caption keeps the server's raw name, brackets
                             ' included.
-                            If MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 AndAlso MyLevel.Properties.GetByUniqueName(myAdomdProperty.UniqueName) IsNot Nothing Then
+                            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.GetByUniqueName(myAdomdProperty.UniqueName) IsNot Nothing Then
                                 myProperty = New MemberProperty(myMember)
                                 myProperty.Caption = myAdomdProperty.Name
                                 myProperty.UniqueName = myAdomdProperty.UniqueName

@@ -41,11 +41,11 @@ Partial Public Class AdomdCube
         MyCmd &= "(|"
         ' This needs a ChildLevel with at least one level property, because LevelProperties(0)
         ' is read at 46. This runs before the Try, so a failure here is not caught.
-        MyCmd = MyCmd & MyParentMember.Hierarchy.UniqueName & ".CurrentMember.Level.Name=""" & MyParentMember.Level.ChildLevel.Name & """"
+        MyCmd = MyCmd & MyParentMember.Hierarchy.UniqueName & ".CurrentMember.Level.Name=""" & MyParentMember.Level.Next.Name & """"
         MyCmd &= ",|"
         ' The measure yields the first level property only when the current member is on the
         ' child level. Otherwise it yields an empty string.
-        MyCmd = MyCmd & MyParentMember.Hierarchy.UniqueName & ".CurrentMember.Properties(""" & MyParentMember.Level.ChildLevel.LevelProperties(0).Name & """)"
+        MyCmd = MyCmd & MyParentMember.Hierarchy.UniqueName & ".CurrentMember.Properties(""" & MyParentMember.Level.Next.LevelProperties(0).Name & """)"
         MyCmd &= ",""""|"
         MyCmd &= ")|"
         MyCmd &= "|"
@@ -64,14 +64,14 @@ Partial Public Class AdomdCube
         'get all level property names of children below actual member
         '-------------------------------------------------------------
         MyLevelNames = ""
-        If MyParentMember.Level.ChildLevel IsNot Nothing Then
-            For MyIndex = 0 To MyParentMember.Level.ChildLevel.LevelProperties.Count - 1
+        If MyParentMember.Level.Next IsNot Nothing Then
+            For MyIndex = 0 To MyParentMember.Level.Next.LevelProperties.Count - 1
                 If MyLevelNames <> "" Then
                     MyLevelNames &= ",|"
                 End If
                 ' Builds a comma list such as
                 ' "[Geo].[City].[Population],|[Geo].[City].[Area]".
-                MyLevelNames = MyLevelNames & MyParentMember.Level.ChildLevel.UniqueName & ".[" & MyParentMember.Level.ChildLevel.LevelProperties(MyIndex).Name & "]"
+                MyLevelNames = MyLevelNames & MyParentMember.Level.Next.UniqueName & ".[" & MyParentMember.Level.Next.LevelProperties(MyIndex).Name & "]"
             Next
         End If
 
@@ -102,12 +102,12 @@ Partial Public Class AdomdCube
                                     MyNewMember.UniqueName = MyTypicalMember.UniqueName
                                     MyNewMember.Name = MyTypicalMember.Name
                                     MyNewMember.Caption = MyTypicalMember.Caption
-                                    MyNewMember.CustomProperties.Add("ChildCount", GetType(Long), MyTypicalMember.ChildCount)
+                                    MyNewMember.CustomMemberProperties.Add("ChildCount", GetType(Long), MyTypicalMember.ChildCount)
                                     ' This is an ordinal, case-sensitive match. Non-default
                                     ' members get no IsDefault entry at all, rather than
                                     ' False.
                                     If String.Equals(MyNewMember.UniqueName, MyParentMember.Hierarchy.DefaultMember) Then
-                                        MyNewMember.CustomProperties.Add("IsDefault", GetType(Boolean), True)
+                                        MyNewMember.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
 
                                     'store level attributes (a.k.a. "member properties")
@@ -117,12 +117,12 @@ Partial Public Class AdomdCube
                                             ' member.
                                             If MyParentMember.UniqueName <> "[Measures].[MeasuresLevel]" Then
                                                 For Each ActMemberProperty As DA.MemberProperty In MyTypicalMember.MemberProperties
-                                                    If MyParentMember.Level.ChildLevel.LevelProperties IsNot Nothing Then
-                                                        If MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 Then
+                                                    If MyParentMember.Level.Next.LevelProperties IsNot Nothing Then
+                                                        If MyParentMember.Level.Next.LevelProperties.Count > 0 Then
                                                             ' Only properties defined on the child level are
                                                             ' copied. Any other property the server returns is
                                                             ' skipped.
-                                                            If MyParentMember.Level.ChildLevel.LevelProperties.GetByName(ActMemberProperty.Name) IsNot Nothing Then
+                                                            If MyParentMember.Level.Next.LevelProperties.GetByName(ActMemberProperty.Name) IsNot Nothing Then
                                                                 ActProperty = New MemberProperty(MyNewMember)
                                                                 ActProperty.UniqueName = ActMemberProperty.UniqueName
                                                                 ActProperty.Name = ActMemberProperty.Name
@@ -195,12 +195,12 @@ Partial Public Class AdomdCube
                                     MyNewMember.UniqueName = MyMember.UniqueName
                                     MyNewMember.Name = MyMember.Name
                                     MyNewMember.Caption = MyMember.Caption
-                                    MyNewMember.CustomProperties.Add("ChildCount", GetType(Long), MyMember.ChildCount)
+                                    MyNewMember.CustomMemberProperties.Add("ChildCount", GetType(Long), MyMember.ChildCount)
                                     ' This is an ordinal, case-sensitive match against the
                                     ' hierarchy's default member. Others get no IsDefault
                                     ' entry.
                                     If String.Equals(MyNewMember.UniqueName, MyHierarchy.DefaultMember) Then
-                                        MyNewMember.CustomProperties.Add("IsDefault", GetType(Boolean), True)
+                                        MyNewMember.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
                                     MyMembers.Add(MyNewMember, False)
                                 Next

@@ -94,11 +94,11 @@ Partial Public Class AdomdCube
                 End If
 
                 ' Choose a filter
-                If mSearchCondition.SearchOperator = SearchOperatorTypeEnum.NoSet Then
+                If mSearchCondition.OperatorType = SearchOperatorTypeEnum.NoSet Then
 
                     ' Only reached when SearchOperator is NoSet. Any other operator leaves the
                     ' result empty for a single condition.
-                    Select Case mSearchCondition.SearchConditionType
+                    Select Case mSearchCondition.ConditionType
 
                         Case SearchConditionTypeEnum.first
 
@@ -203,7 +203,7 @@ Partial Public Class AdomdCube
                 For Each mSearchCondition In MySearchConditions
 
                     'Choose a filter
-                    Select Case mSearchCondition.SearchConditionType
+                    Select Case mSearchCondition.ConditionType
 
                         ' The first condition that yields members becomes the result. Later
                         ' conditions append their own fetch with Add, so results are a
@@ -459,7 +459,7 @@ Partial Public Class AdomdCube
 
                 mMember = New Member(MyLevel)
 
-                mMember.AdomdMember = mAdolmdmember
+                mMember.ServerMember = mAdolmdmember
 
                 mMember.Name = mAdolmdmember.Name
 
@@ -469,13 +469,13 @@ Partial Public Class AdomdCube
 
                 ' The child count is stored as a Long custom property, so readers must unbox
                 ' it as Long.
-                mMember.CustomProperties.Add("ChildCount", GetType(Long), mAdolmdmember.ChildCount)
+                mMember.CustomMemberProperties.Add("ChildCount", GetType(Long), mAdolmdmember.ChildCount)
 
                 ' IsDefault is added only for the hierarchy default member. Other members have
                 ' no IsDefault entry at all rather than one set to False.
                 If String.Equals(mMember.UniqueName, MyLevel.Hierarchy.DefaultMember) Then
 
-                    mMember.CustomProperties.Add("IsDefault", GetType(Boolean), True)
+                    mMember.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
 
                 End If
 

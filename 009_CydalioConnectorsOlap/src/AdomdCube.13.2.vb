@@ -51,8 +51,8 @@ Partial Public Class AdomdCube
 
                 ' Use the ADOMD member already held by the start member; otherwise look it up
                 ' by unique name.
-                If Not MyStartMember.ADOMDObject Is Nothing Then
-                    VevAdomdParentMember = CType(MyStartMember.ADOMDObject, Microsoft.AnalysisServices.AdomdClient.Member)
+                If Not MyStartMember.ServerMember Is Nothing Then
+                    VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
                     VevAdomdParentMember = CType(GetAdomdMembers(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                 End If
@@ -71,7 +71,7 @@ Partial Public Class AdomdCube
 
                     ' With a single condition only the lLineEqual operator is handled. Any
                     ' other operator falls through, and an empty collection is returned.
-                    If VevlSearchCondition.Operator = SearchOperatorTypeEnum.lLineEqual Then
+                    If VevlSearchCondition.OperatorType = SearchOperatorTypeEnum.lLineEqual Then
                         Select Case VevlSearchCondition.ConditionType
 
                             Case SearchConditionTypeEnum.MemberPropertyOfObject
@@ -79,29 +79,29 @@ Partial Public Class AdomdCube
                                 ' to read, not as text to match. The match uses PropertyName
                                 ' and PropertyValue. MemberPropertyOfObject maps to Contains
                                 ' and NotLike to NotContains.
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                             Case SearchConditionTypeEnum.NotLike
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                             Case SearchConditionTypeEnum.StartWith
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                             Case SearchConditionTypeEnum.Eend_With
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                             Case SearchConditionTypeEnum.First_children
-                                Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                             Case SearchConditionTypeEnum.Last_children
                                 ' Same offset rule as the multi-condition branch. 10 children
                                 ' and N = 3 give offset 7. A negative result becomes 0, so an
                                 ' N above the child count reads from the first child.
-                                VevCount = VevAdomdParentMember.ChildCount - VevlSearchCondition.ConditionValue
+                                VevCount = VevAdomdParentMember.ChildCount - VevlSearchCondition.SearchValue
                                 If VevCount < 0 Then
                                     VevCount = 0
                                 End If
-                                Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, VevCount, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, VevCount, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                         End Select
                     End If
@@ -121,8 +121,8 @@ Partial Public Class AdomdCube
                     Return VevMembers
                 End If
 
-                If Not MyStartMember.ADOMDObject Is Nothing Then
-                    VevAdomdParentMember = CType(MyStartMember.ADOMDObject, Microsoft.AnalysisServices.AdomdClient.Member)
+                If Not MyStartMember.ServerMember Is Nothing Then
+                    VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
                     VevAdomdParentMember = CType(GetAdomdMembers(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                 End If
@@ -146,33 +146,33 @@ Partial Public Class AdomdCube
                             ' While nothing has been gathered, the result replaces the empty
                             ' collection; after that it is appended.
                             If VevMembers.Count = 0 Then
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
-                                VevMembersForEqual = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembersForEqual = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.Contains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                                 VevMembers.AddRange(VevMembersForEqual)
                             End If
 
                         Case SearchConditionTypeEnum.NotLike
                             If VevMembers.Count = 0 Then
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
-                                VevMembersForNotEqual = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembersForNotEqual = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                                 VevMembers.AddRange(VevMembersForNotEqual)
                             End If
 
                         Case SearchConditionTypeEnum.StartWith
                             If VevMembers.Count = 0 Then
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
-                                VevMembersForLess = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembersForLess = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                                 VevMembers.AddRange(VevMembersForLess)
                             End If
 
                         Case SearchConditionTypeEnum.Eend_With
                             If VevMembers.Count = 0 Then
-                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
-                                VevMembersForGreater = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.PropertyValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                                VevMembersForGreater = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                                 VevMembers.AddRange(VevMembersForGreater)
                             End If
 
@@ -180,17 +180,17 @@ Partial Public Class AdomdCube
                         ' conditions are dropped, and conditions after this one are not
                         ' applied.
                         Case SearchConditionTypeEnum.First_children
-                            Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.Last_children
                             ' The last N children start at ChildCount minus N, with a floor of
                             ' zero. Example: 10 children and N = 3 give offset 7, so children
                             ' 7 to 9 are read. N = 15 gives offset 0 and still asks for 15.
-                            VevOffest = VevAdomdParentMember.ChildCount - VevlSearchCondition.ConditionValue
+                            VevOffest = VevAdomdParentMember.ChildCount - VevlSearchCondition.SearchValue
                             If VevOffest < 0 Then
                                 VevOffest = 0
                             End If
-                            Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, VevOffest, VevlSearchCondition.ConditionValue, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, VevOffest, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
                     End Select
 
@@ -307,7 +307,7 @@ togo1:
                     For Each VevAdomdMember In VevAdomdMembers
                         VevMember = New Member(MyParentMember.Level)
                         With VevMember
-                            .ADOMDObject = VevAdomdMember
+                            .ServerMember = VevAdomdMember
                             .Name = VevAdomdMember.Name
                             .UniqueName = VevAdomdMember.UniqueName
                             .Caption = VevAdomdMember.Caption

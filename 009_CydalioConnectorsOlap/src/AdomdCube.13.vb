@@ -46,7 +46,7 @@ Partial Public Class AdomdCube
         Try
             ' The cache is only consulted when the child level defines properties, so members of a
             ' level without properties always come from the server.
-            If Not MyParentMember.Level.ChildLevel Is Nothing AndAlso Not MyParentMember.Level.ChildLevel.LevelProperties Is Nothing AndAlso MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 Then
+            If Not MyParentMember.Level.Next Is Nothing AndAlso Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 Then
                 ReturnMembers = GetCachedMembers(MyParentMember)
             End If
 
@@ -56,16 +56,16 @@ Partial Public Class AdomdCube
 
             AdomdCollection = Nothing
 
-            If Not MyParentMember.Level.ChildLevel Is Nothing AndAlso Not MyParentMember.Level.ChildLevel.LevelProperties Is Nothing AndAlso MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 Then
+            If Not MyParentMember.Level.Next Is Nothing AndAlso Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 Then
                 'Resize the member properties array.
-                ReDim CurrentMemberProperties(MyParentMember.Level.ChildLevel.LevelProperties.Count - 1)
+                ReDim CurrentMemberProperties(MyParentMember.Level.Next.LevelProperties.Count - 1)
 
                 ' Each requested property is named as child level unique name plus the bracketed
                 ' property name, e.g. level "[Product].[Category]" and property "Color" give
                 ' "[Product].[Category].[Color]".
-                For i = 0 To MyParentMember.Level.ChildLevel.LevelProperties.Count - 1
+                For i = 0 To MyParentMember.Level.Next.LevelProperties.Count - 1
                     CurrentMemberProperties(i) = ""
-                    CurrentMemberProperties(i) &= MyParentMember.Level.ChildLevel.UniqueName & ".[" & MyParentMember.Level.ChildLevel.LevelProperties(i).Name & "]"
+                    CurrentMemberProperties(i) &= MyParentMember.Level.Next.UniqueName & ".[" & MyParentMember.Level.Next.LevelProperties(i).Name & "]"
                 Next
 
                 ReDim AdomdFilters(0)
@@ -89,9 +89,9 @@ Partial Public Class AdomdCube
 
             For Each ParentMember In AdomdCollection
 
-                MyCubeLevel = MyParentMember.Level.ChildLevel
+                MyCubeLevel = MyParentMember.Level.Next
                 CurrentMember = New Member(MyCubeLevel)
-                CurrentMember.AdomdMember = ParentMember
+                CurrentMember.ServerMember = ParentMember
                 CurrentMember.Name = ParentMember.Name
                 CurrentMember.UniqueName = ParentMember.UniqueName
                 CurrentMember.Caption = ParentMember.Caption
@@ -103,9 +103,9 @@ Partial Public Class AdomdCube
                     CurrentMember.Attributes.Add("IsDefault", GetType(Boolean), True)
                 End If
 
-                If Not MyParentMember.Level.ChildLevel Is Nothing AndAlso Not MyParentMember.Level.ChildLevel.LevelProperties Is Nothing AndAlso MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 Then
+                If Not MyParentMember.Level.Next Is Nothing AndAlso Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 Then
 
-                    For MemberPropertyOrdinal = 0 To MyParentMember.Level.ChildLevel.LevelProperties.Count - 1
+                    For MemberPropertyOrdinal = 0 To MyParentMember.Level.Next.LevelProperties.Count - 1
 
                         'Create current member property.
                         CurrentMemberProperty = New MemberProperty(CurrentMember)
@@ -117,7 +117,7 @@ Partial Public Class AdomdCube
                         MemberPropertyUniqueName = ""
                         MemberPropertyUniqueName &= MyParentMember.UniqueName & "."
                         MemberPropertyUniqueName &= "["
-                        MemberPropertyUniqueName &= MyParentMember.Level.ChildLevel.LevelProperties(MemberPropertyOrdinal).Name
+                        MemberPropertyUniqueName &= MyParentMember.Level.Next.LevelProperties(MemberPropertyOrdinal).Name
                         MemberPropertyUniqueName &= "]"
 
                         CurrentMemberProperty.UniqueName = MemberPropertyUniqueName
@@ -200,9 +200,9 @@ Partial Public Class AdomdCube
 
             For Each ParentMember In ChildrenMemberCollection
 
-                MyCubeLevel = MyParentMember.Level.ChildLevel
+                MyCubeLevel = MyParentMember.Level.Next
                 CurrentMember = New Member(MyCubeLevel)
-                CurrentMember.AdomdMember = ParentMember
+                CurrentMember.ServerMember = ParentMember
                 CurrentMember.Name = ParentMember.Name
                 CurrentMember.UniqueName = ParentMember.UniqueName
                 CurrentMember.Caption = ParentMember.Caption
@@ -214,7 +214,7 @@ Partial Public Class AdomdCube
                 End If
 
                 'Get the MemberProperties from OLE DB.
-                If MyInludeMemberProperties AndAlso Not MyParentMember.Level.ChildLevel Is Nothing AndAlso Not MyParentMember.Level.ChildLevel.LevelProperties Is Nothing AndAlso MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 Then
+                If MyInludeMemberProperties AndAlso Not MyParentMember.Level.Next Is Nothing AndAlso Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 Then
 
                     ' Properties are not read for children of "[Measures].[MeasuresLevel]".
                     If Not ParentMember.Properties Is Nothing AndAlso ParentMember.Properties.Count > 0 AndAlso MyParentMember.UniqueName <> "[Measures].[MeasuresLevel]" Then
@@ -225,7 +225,7 @@ Partial Public Class AdomdCube
                             ' collection has an item under that property's unique name. Its name
                             ' is stored as the server returns it, unlike the first overload, which
                             ' keeps only the last bracketed part.
-                            If Not MyParentMember.Level.ChildLevel.LevelProperties Is Nothing AndAlso MyParentMember.Level.ChildLevel.LevelProperties.Count > 0 AndAlso Not MyParentMember.Level.ChildLevel.LevelProperties.Item(CurrentMemberPropertyAdomd.UniqueName) Is Nothing Then
+                            If Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 AndAlso Not MyParentMember.Level.Next.LevelProperties.Item(CurrentMemberPropertyAdomd.UniqueName) Is Nothing Then
 
                                 CurrentMemberProperty = New MemberProperty(CurrentMember)
                                 CurrentMemberProperty.Name = CurrentMemberPropertyAdomd.Name

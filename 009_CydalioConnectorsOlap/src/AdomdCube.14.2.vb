@@ -74,12 +74,12 @@ End Property
                                     MyInnerMember.UniqueName = MyAdomdMember.UniqueName
                                     MyInnerMember.Caption = MyAdomdMember.Caption
 
-                                    MyInnerMember.CustomProperties.Add("ChildCount", GetType(Long), MyAdomdMember.ChildCount)
+                                    MyInnerMember.CustomMemberProperties.Add("ChildCount", GetType(Long), MyAdomdMember.ChildCount)
 
                                     ' IsDefault is added only on a match. On other members the
                                     ' property is absent rather than False.
                                     If String.Equals(MyInnerMember.UniqueName, CStr(MyLevel.BaseUniqueName)) Then
-                                        MyInnerMember.CustomProperties.Add("IsDefault", GetType(Boolean), True)
+                                        MyInnerMember.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
 
                                     If Not (MyAdomdMember.MemberProperties Is Nothing) Then
@@ -172,10 +172,10 @@ End Property
                                     aCategory.UniqueName = MyAdomdMember.UniqueName
                                     aCategory.Caption = MyAdomdMember.Caption
 
-                                    aCategory.CustomProperties.Add("ChildCount", GetType(Long), MyAdomdMember.ChildCount)
+                                    aCategory.CustomMemberProperties.Add("ChildCount", GetType(Long), MyAdomdMember.ChildCount)
 
                                     If String.Equals(aCategory.UniqueName, CStr(MyLevel.BaseUniqueName)) Then
-                                        aCategory.CustomProperties.Add("IsDefault", GetType(Boolean), True)
+                                        aCategory.CustomMemberProperties.Add("IsDefault", GetType(Boolean), True)
                                     End If
 
                                     If Not (MyAdomdMember.MemberProperties Is Nothing) Then

@@ -253,19 +253,19 @@ Partial Public Class AdomdCube
 
                             MyMember = New Member(MyLevel)
 
-                            MyMember.AdomdMember = MyMemberFirstChild
+                            MyMember.ServerMember = MyMemberFirstChild
                             MyMember.Name = MyMemberFirstChild.Name
                             MyMember.UniqueName = MyMemberFirstChild.UniqueName
                             MyMember.Caption = MyMemberFirstChild.Caption
 
-                            MyMember.Properties.Add("ChildCount", GetType(Integer), CInt(MyMemberFirstChild.ChildCount))
+                            MyMember.MemberProperties.Add("ChildCount", GetType(Integer), CInt(MyMemberFirstChild.ChildCount))
 
                             ' A member is the default when its unique name equals the hierarchy's
                             ' DefaultMember string.
-                            If MyMember.UniqueName = MyLevel.ParentHierarchy.DefaultMember Then
-                                MyMember.Properties.Add("IsDefault", GetType(Boolean), True)
+                            If MyMember.UniqueName = MyLevel.Hierarchy.DefaultMember Then
+                                MyMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                             Else
-                                MyMember.Properties.Add("IsDefault", GetType(Boolean), False)
+                                MyMember.MemberProperties.Add("IsDefault", GetType(Boolean), False)
                             End If
 
                             ' In a ragged hierarchy the first child may sit below the level that
@@ -289,7 +289,7 @@ Partial Public Class AdomdCube
 
                                     MyCurrentMember = MyChildMembers(0)
 
-                                    If MyCurrentMember.LevelName <> MyLevel.ChildLevel.UniqueName Then
+                                    If MyCurrentMember.LevelName <> MyLevel.Next.UniqueName Then
 
                                         MyLevel = Nothing
 

@@ -27,7 +27,7 @@ Partial Public Class AdomdCube : Inherits Cube
                         With Dimension
                             ' The ADOMD dimension is kept on the model dimension along with the
                             ' copied values.
-                            pDimension.AdomdDimension = Dimension
+                            pDimension.ServerDimension = Dimension
                             pDimension.Caption = .Caption
                             pDimension.Description = .Description
                             pDimension.HierarchyCount = .Hierarchies.Count

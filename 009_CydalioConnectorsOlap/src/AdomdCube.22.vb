@@ -174,7 +174,7 @@ LoopIt:
                             If Not IsDBNull(rows("CHILDREN_CARDINALITY")) Then
                                 ' The child count is stored as a Long under "ChildCount"; a member
                                 ' with a DBNull count gets no such property.
-                                mem.Properties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
+                                mem.MemberProperties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
                             End If
 
                             mems.Add(mem, False)
@@ -269,7 +269,7 @@ LoopIt:
                             End If
 
                             If Not IsDBNull(rows("CHILDREN_CARDINALITY")) Then
-                                chldre.Properties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
+                                chldre.MemberProperties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
                             End If
 
                             chldres.Add(chldre, False)

@@ -33,7 +33,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
         Dim MyPropertyEnumerator As Microsoft.AnalysisServices.AdomdClient.PropertyCollection.Enumerator
         Dim MyPropertyName As String
 
-        MyDimension.AdomdObject = MyAdomdObject
+        MyDimension.ServerDimension = MyAdomdObject
         If Not MyAdomdObject Is Nothing Then
             If Not MyAdomdObject.Hierarchies Is Nothing Then
                 If MyAdomdObject.Hierarchies.Count > 0 Then
@@ -167,7 +167,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
         Dim MyPropertyEnumerator As Microsoft.AnalysisServices.AdomdClient.LevelPropertyCollection.Enumerator
 
 
-        MyHierarchy.AdomdObject = MyAdomdObject
+        MyHierarchy.ServerHierarchy = MyAdomdObject
         If Not MyAdomdObject Is Nothing Then
             If Not MyAdomdObject.Levels Is Nothing Then
 
@@ -178,7 +178,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                         MyAdomdLevel = MyAdomdLevelEnumerator.Current
                         MyLevel = New Connectors.Olap.Level(MyHierarchy)
 
-                        MyLevel.AdomdObject = MyAdomdLevel
+                        MyLevel.ServerLevel = MyAdomdLevel
                         MyLevel.Name = MyAdomdLevel.Name
                         MyLevel.Description = MyAdomdLevel.Description
                         MyLevel.UniqueName = MyAdomdLevel.UniqueName

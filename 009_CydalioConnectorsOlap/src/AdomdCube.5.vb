@@ -35,19 +35,19 @@ Partial Public Class AdomdCube
 
             MyMeasureGroup = New MeasureGroup(MyLevel, MeasureGroupEnum.Standard)
             MyMeasureGroup.Name = "(none)"
-            MyMeasureGroup.FullName = MyLevel.FullName & ".[" & MyMeasureGroup.Name & "]"
+            MyMeasureGroup.UniqueName = MyLevel.UniqueName & ".[" & MyMeasureGroup.Name & "]"
 
             For Each MyMeasure In MyCubeDef.Measures
 
                 NewMeasure = New Measure(MyMeasureGroup, MeasureScopeEnum.Cube)
                 NewMeasure.Name = MyMeasure.Name
-                NewMeasure.FullName = MyMeasure.UniqueName
+                NewMeasure.UniqueName = MyMeasure.UniqueName
                 NewMeasure.Caption = MyMeasure.Caption
                 ' Every measure gets an IsDefaultMember entry; it is added again as True when its
                 ' unique name equals the dimension's default member.
                 NewMeasure.Attributes.Add("IsDefaultMember", GetType(Boolean), False)
 
-                If NewMeasure.FullName.Equals(MyLevel.Dimension.DefaultMember) Then
+                If NewMeasure.UniqueName.Equals(MyLevel.Dimension.DefaultMember) Then
                     NewMeasure.Attributes.Add("IsDefaultMember", GetType(Boolean), True)
                 End If
 
@@ -133,12 +133,12 @@ Partial Public Class AdomdCube
 
                     NewMeasureGroup = New MeasureGroup(MyLevel, MeasureGroupEnum.Standard)
                     NewMeasureGroup.Name = NewMeasure.GroupName
-                    NewMeasureGroup.FullName = Me.FullName + ".[" + NewMeasureGroup.Name + "]"
+                    NewMeasureGroup.UniqueName = Me.FullName + ".[" + NewMeasureGroup.Name + "]"
 
-                    MyLevel.MeasureGroups.Add(NewMeasureGroup)
+                    MyLevel.UserMeasureGroups.Add(NewMeasureGroup)
 
-                    If Not MyLevel.MeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                        CType(MyLevel.MeasureGroups.Item(NewMeasure.GroupName), MeasureGroup). _
+                    If Not MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
+                        CType(MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup). _
                             AddMeasureToMeasureGroup(NewMeasure)
                     End If
 
@@ -148,10 +148,10 @@ Partial Public Class AdomdCube
                         ' measure, even when it is filed in the list of the group found by name.
                         NewMeasureDisplayFolder = New MeasureDisplayFolder(NewMeasureGroup)
                         NewMeasureDisplayFolder.Name = NewMeasure.DisplayFolder
-                        NewMeasureDisplayFolder.FullName = NewMeasureGroup.FullName & ".[" & NewMeasureDisplayFolder.Name & "]"
+                        NewMeasureDisplayFolder.UniqueName = NewMeasureGroup.UniqueName & ".[" & NewMeasureDisplayFolder.Name & "]"
 
-                        If Not MyLevel.MeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                            CType(MyLevel.MeasureGroups.Item(NewMeasure.GroupName), MeasureGroup).MeasureDisplayFolders. _
+                        If Not MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
+                            CType(MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup).MeasureDisplayFolders. _
                                 Add(NewMeasureDisplayFolder)
                         End If
 
@@ -198,13 +198,13 @@ Partial Public Class AdomdCube
 
         MyAttributes = String.Empty
 
-        If Not MyPivotMember.Level.Properties Is Nothing AndAlso _
-            MyPivotMember.Level.Properties.Count > 0 Then
+        If Not MyPivotMember.Level.LevelProperties Is Nothing AndAlso _
+            MyPivotMember.Level.LevelProperties.Count > 0 Then
 
             ' The cast throws if Properties is not a List(Of LevelProperty); this runs outside the
             ' Try, so the error reaches the caller.
-            For Each MyLevelProperty In CType(MyPivotMember.Level.Properties, Collections.Generic.List(Of LevelProperty))
-                MyCPStrings.Add(MyLevelProperty.FullName)
+            For Each MyLevelProperty In CType(MyPivotMember.Level.LevelProperties, Collections.Generic.List(Of LevelProperty))
+                MyCPStrings.Add(MyLevelProperty.UniqueName)
             Next
 
         End If

@@ -111,7 +111,7 @@ Partial Public Class AdomdCube
         End If
 
         'load all the adomd dimensions data into the dimension object
-        MyDimension.AdomdObject = myAdomdObject
+        MyDimension.ServerDimension = myAdomdObject
         MyDimension.Caption = myAdomdObject.Caption
         MyDimension.Description = myAdomdObject.Description
         MyDimension.HierarchyCount = myAdomdObject.Hierarchies.Count

@@ -130,14 +130,14 @@ Partial Public Class AdomdCube
             vMember.Name = MyAdomdMember.Name
             vMember.UniqueName = MyAdomdMember.UniqueName
             vMember.Caption = MyAdomdMember.Caption
-            vMember.Properties.Add("ChildCount", GetType(Integer), CInt(MyAdomdMember.ChildCount))
+            vMember.MemberProperties.Add("ChildCount", GetType(Integer), CInt(MyAdomdMember.ChildCount))
 
             ' IsDefault is an exact string match against the hierarchy's default member unique
             ' name.
             If vMember.UniqueName = vLevel.Hierarchy.DefaultMember Then
-                vMember.Properties.Add("IsDefault", GetType(Boolean), True)
+                vMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
             Else
-                vMember.Properties.Add("IsDefault", GetType(Boolean), False)
+                vMember.MemberProperties.Add("IsDefault", GetType(Boolean), False)
             End If
         End If
 

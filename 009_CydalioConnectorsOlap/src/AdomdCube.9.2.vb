@@ -43,7 +43,7 @@ Partial Public Class AdomdCube
         CellSetQuery += ",|"
         ' MyLevel.Properties(0) is read while the query is built, before the Try, so a level with
         ' no properties throws to the caller instead of returning an empty list.
-        CellSetQuery = CellSetQuery & MyLevel.Hierarchy.UniqueName & ".CurrentMember.Properties(""" & MyLevel.Properties(0).Name & """)"
+        CellSetQuery = CellSetQuery & MyLevel.Hierarchy.UniqueName & ".CurrentMember.Properties(""" & MyLevel.LevelProperties(0).Name & """)"
         CellSetQuery += ",""""|"
         CellSetQuery += ")|"
         CellSetQuery += "|"
@@ -61,14 +61,14 @@ Partial Public Class AdomdCube
 
         PropertiesList = ""
 
-        For I = 0 To MyLevel.Properties.Count - 1
+        For I = 0 To MyLevel.LevelProperties.Count - 1
 
             ' The comma goes only between entries, so the list never ends in one.
             If PropertiesList <> "" Then PropertiesList += ",|"
 
             ' For level [Geo].[City] with properties Pop and Area this gives
             ' "[Geo].[City].[Pop],|[Geo].[City].[Area]".
-            PropertiesList = PropertiesList & MyLevel.UniqueName & ".[" & MyLevel.Properties(I).Name & "]"
+            PropertiesList = PropertiesList & MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(I).Name & "]"
 
         Next I
 
@@ -99,7 +99,7 @@ Partial Public Class AdomdCube
                         For Each bfgMember In bfgPosition.Members
 
                             tmpMember = New Member(MyLevel)
-                            tmpMember.AdomdMember = bfgMember
+                            tmpMember.ServerMember = bfgMember
                             tmpMember.UniqueName = bfgMember.UniqueName
                             tmpMember.Name = bfgMember.Name
                             tmpMember.Caption = bfgMember.Caption
@@ -114,7 +114,7 @@ Partial Public Class AdomdCube
 
                                 For Each bfgMemberProperty In bfgMember.MemberProperties
 
-                                    If MyLevel.Properties IsNot Nothing AndAlso MyLevel.Properties.Count > 0 AndAlso MyLevel.Properties.GetByName(bfgMemberProperty.Name) IsNot Nothing Then
+                                    If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.GetByName(bfgMemberProperty.Name) IsNot Nothing Then
 
                                         tmpMemberProperty = New MemberProperty(tmpMember)
                                         tmpMemberProperty.UniqueName = bfgMemberProperty.UniqueName

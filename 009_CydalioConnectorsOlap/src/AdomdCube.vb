@@ -90,7 +90,7 @@ Partial Public Class AdomdCube
                 Dim MyLevel As Level = SystemDimensionMeasures()
                 If Not MyLevel Is Nothing Then
                     If MyServer.MajorVersion > 0 Then
-                        Dim MyMeasureGroups As MeasureGroups = MyLevel.MeasureGroups
+                        Dim MyMeasureGroups As MeasureGroups = MyLevel.UserMeasureGroups
                         If Not MyMeasureGroups Is Nothing AndAlso MyMeasureGroups.Count > 0 Then
                             For Each MyMeasureGroup In MyMeasureGroups
                                 ' Cleared first so that repeated loads do not append duplicate
@@ -188,11 +188,11 @@ Partial Public Class AdomdCube
                     End If
                 Else
                     'Get all members
-                    If MyLevel.AdomdLevel Is Nothing Then
+                    If MyLevel.ServerLevel Is Nothing Then
                         Return MyMembers
                     End If
 
-                    MyAdomdLevel = MyLevel.AdomdLevel
+                    MyAdomdLevel = MyLevel.ServerLevel
                     ' A level reporting no members returns an empty list without querying
                     ' members.
                     If MyAdomdLevel.MemberCount <= 0 Then
@@ -265,13 +265,13 @@ Partial Public Class AdomdCube
                     If MyMembers.Count > 0 Then
                         ' The ADOMD member is kept only when it produced children, so later
                         ' calls can reuse it.
-                        MyMember.AdomdMember = MyAdomdMember
+                        MyMember.ServerMember = MyAdomdMember
                     End If
                 Else
                     ' Reuses the stored ADOMD member when present, to avoid a lookup by unique
                     ' name.
-                    If Not MyMember.AdomdMember Is Nothing Then
-                        MyAdomdMember = MyMember.AdomdMember
+                    If Not MyMember.ServerMember Is Nothing Then
+                        MyAdomdMember = MyMember.ServerMember
                     Else
                         MyAdomdMember = GetAdomdMember(MyMember.UniqueName)
                     End If
@@ -299,7 +299,7 @@ Partial Public Class AdomdCube
 
                         MyMembers = MyCubeMembers(MyMember, MyAdomdMember)
                         If MyMembers.Count > 0 Then
-                            MyMember.AdomdMember = MyAdomdMember
+                            MyMember.ServerMember = MyAdomdMember
                         End If
                     End If
                 End If
