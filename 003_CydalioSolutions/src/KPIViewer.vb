@@ -119,7 +119,7 @@ Public Class KPIViewer
     '-------------------------------------------------------------------
     Public ReadOnly Property DataSource() As DataSource
         Get
-            Dim mvarDataSource As Solutions.DataSource
+            Dim mvarDataSource As Cydalio.Solutions.DataSource
             Dim mvarDataSourceID As String
             '----------------------------------------
             mvarDataSource = Nothing
@@ -141,7 +141,7 @@ Public Class KPIViewer
             Dim mvarDatabaseName As String
             Dim mvarServerName As String
             Dim mvarCube As Cydalio.Connectors.Olap.Cube
-            Dim mvarDataSource As Solutions.DataSource
+            Dim mvarDataSource As Cydalio.Solutions.DataSource
             Dim mvarError As Common.ErrorInfo.ApplicationError
             '----------------------------------------
             mvarDataSource = Me.DataSource
@@ -161,7 +161,7 @@ Public Class KPIViewer
                     ' The cube found directly is wrapped in a data source built from the
                     ' stored DataSourceID and DataSourceName. Only its Cube is returned; the
                     ' wrapper is not kept on this object.
-                    mvarDataSource = Solutions.DataSource.CreateInstance(Me.Owner.DataSourceClient, Me.DataSourceID, Me.DataSourceName, mvarCube)
+                    mvarDataSource = Cydalio.Solutions.DataSource.CreateInstance(Me.Owner.DataSourceClient, Me.DataSourceID, Me.DataSourceName, mvarCube)
                 End If
             End If
             '----------------------------------------

@@ -65,7 +65,7 @@ Partial Public Class SolutionClient
                     myNameElement.AppendChild(mvarDocument.CreateCDataSection(myPivotStyle.Name))
                     myDescriptionElement.AppendChild(mvarDocument.CreateCDataSection(myPivotStyle.Description))
 
-                    For Each C As PivotStyle In myPivotStyle.Styles
+                    For Each C As PivotStyle In myPivotStyle.PivotStyles
                         Dim S As XmlElement = mvarDocument.CreateElement(GetType(PivotStyle).Name)
                         If Not S Is Nothing Then
                             Dim X As String = C.Name

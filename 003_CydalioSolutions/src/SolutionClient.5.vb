@@ -194,4 +194,39 @@ Partial Public Class SolutionClient
             End Try
         End Set
     End Property
+    ' The client's settings in the Configuration node of Solutions.Cydalio, once the file is read.
+    Private ReadOnly Property LocalConfig() As SolutionClient
+        Get
+            If mvarDocument Is Nothing Then Return Nothing
+            Return Me
+        End Get
+    End Property
+
+    Private Function GetConfiguration(ByVal MyName As String) As String
+        Return XMLHelper.ParseCDataSection(Me.ConfigurationNode, MyName)
+    End Function
+
+    Private Sub SetConfiguration(ByVal MyName As String, ByVal MyValue As String)
+        Dim MyNode As XmlNode = Me.ConfigurationNode.SelectSingleNode(MyName)
+        If MyNode Is Nothing Then
+            PrepareDocElement(CType(Me.ConfigurationNode, XmlElement), MyName)
+            MyNode = Me.ConfigurationNode.SelectSingleNode(MyName)
+        End If
+        MyNode.InnerXml = String.Empty
+        MyNode.AppendChild(mvarDocument.CreateCDataSection(MyValue))
+    End Sub
+
+    ' A stored member name, or the default schema when the text names none.
+    Private Function VerifyColorSchemaEnumString(ByVal MyString As String) As ColorSchemaEnum
+        Dim MyValue As ColorSchemaEnum
+        If [Enum].TryParse(MyString, MyValue) Then Return MyValue
+        Return ColorSchemaEnum.DefaultWindowsColorSchema
+    End Function
+
+    Private Function VerifyLanguageEnumString(ByVal MyString As String) As LanguageEnum
+        Dim MyValue As LanguageEnum
+        If [Enum].TryParse(MyString, MyValue) Then Return MyValue
+        Return LanguageEnum.English
+    End Function
+
 End Class

@@ -28,10 +28,10 @@ Partial Public Class SolutionClient
 
             ' With no ToolTipProvider this is False whatever the file holds. A missing attribute
             ' also reads as False.
-            If Me.ToolTipProvider Is Nothing Then
+            If Me.SuperToolTipNode Is Nothing Then
                 ShowToolTips = False
             Else
-                MyValue = Me.SettingsElement.GetAttribute("SuperToolTip")
+                MyValue = CType(Me.ConfigurationNode, XmlElement).GetAttribute("SuperToolTip")
                 If Not String.IsNullOrEmpty(MyValue) Then
                     ' The setter stores CStr(value), "True" or "False", which CBool reads back.
                     ShowToolTips = CBool(MyValue)
@@ -43,7 +43,7 @@ Partial Public Class SolutionClient
         Set(ByVal value As Boolean)
             ' Each assignment saves the whole document to mvarConfigFile at once.
             Try
-                Me.SettingsElement.SetAttribute("SuperToolTip", CStr(value))
+                CType(Me.ConfigurationNode, XmlElement).SetAttribute("SuperToolTip", CStr(value))
 
                 '' Save XML File
                 Call XMLHelper.SaveXML(mvarDocument, mvarConfigFile)
@@ -59,10 +59,10 @@ Partial Public Class SolutionClient
 
             ' With no ExcelProvider this is False whatever the file holds. A missing attribute
             ' also reads as False.
-            If Me.ExcelProvider Is Nothing Then
+            If Me.SaveAsExcelNode Is Nothing Then
                 SaveAsExcel = False
             Else
-                MyValue = Me.SettingsElement.GetAttribute("SaveAsExcel")
+                MyValue = CType(Me.ConfigurationNode, XmlElement).GetAttribute("SaveAsExcel")
                 If Not String.IsNullOrEmpty(MyValue) Then
                     SaveAsExcel = CBool(MyValue)
                 Else
@@ -72,7 +72,7 @@ Partial Public Class SolutionClient
         End Get
         Set(ByVal value As Boolean)
             Try
-                Me.SettingsElement.SetAttribute("SaveAsExcel", CStr(value))
+                CType(Me.ConfigurationNode, XmlElement).SetAttribute("SaveAsExcel", CStr(value))
 
                 '' Save XML File
                 Call XMLHelper.SaveXML(mvarDocument, mvarConfigFile)
@@ -89,18 +89,18 @@ Partial Public Class SolutionClient
 
     Private Sub ReadConfiguration()
         Try
-            Dim MyFileName As String = Me.Name
+            Dim MyFileName As String = Me.RootFolder
             Dim MyErr As ApplicationError = Nothing
             Dim MyErrMsg As String
             Dim MyFileExists As Boolean
 
             '' Build Config File Name
-            MyFileName = StringHelper.ReplaceString(MyFileName, "\")
-            MyFileName = ReplaceString(MyFileName, CONFIGURATION_FILENAME)
+            MyFileName = MyFileName & "\"
+            MyFileName = MyFileName & CONFIGURATION_FILENAME
 
             '' Save Config File Name
             mvarConfigFile = MyFileName
-            MyFileExists = FileExists(mvarConfigFile)
+            MyFileExists = IO.File.Exists(mvarConfigFile)
 
             If MyFileExists = False Then
                 '' Create File
@@ -123,7 +123,7 @@ Partial Public Class SolutionClient
     End Sub
 
     ''' <summary>
-    ''' The new file holds one Solution entry whose CDATA is Me.Name. It is then read back through
+    ''' The new file holds one Solution entry whose CDATA is Me.RootFolder. It is then read back through
     ''' ReadDocumentXML, which adds the other sections and sets the node fields.
     ''' </summary>
     Private Sub CreateConfigurationFile()
@@ -153,7 +153,7 @@ Partial Public Class SolutionClient
             '' Create Solution Node
             MySolutionNode = MyDocument.CreateElement("Solution")
             Call MySolutionsNode.AppendChild(MySolutionNode)
-            MySolutionData = MyDocument.CreateCDataSection(Me.Name)
+            MySolutionData = MyDocument.CreateCDataSection(Me.RootFolder)
             Call MySolutionNode.AppendChild(MySolutionData)
 
             Using MyWriter As New StreamWriter(mvarConfigFile, False, XMLHelper.xmlEncoding)
@@ -165,7 +165,7 @@ Partial Public Class SolutionClient
             MyData = XMLHelper.ReadFile(mvarConfigFile, MyErr)
 
             '' Create System Solution Structure
-            Dim MySolution As Solution = New Solution(Me, Me.Name, True)
+            Dim MySolution As Solution = New Solution(Me, Me.RootFolder, True)
 
             '' Create XML Data
             Call Me.ReadDocumentXML(MyData)
@@ -278,10 +278,10 @@ Partial Public Class SolutionClient
             If MyRegistered = True Then
 
                 '' Remove Previous Items
-                Call RemoveChildNodes(mvarStartPageNode)
+                mvarStartPageNode.InnerXml = String.Empty
 
                 '' Add new InnerXml
-                Call AddInnerXML(mvarStartPageNode, MyInnerXML)
+                mvarStartPageNode.InnerXml = MyInnerXML
 
                 '' Save XML File
                 Call XMLHelper.SaveXML(mvarDocument, mvarConfigFile)
@@ -312,7 +312,7 @@ Partial Public Class SolutionClient
                 ' Names are compared after ToUpper, so "Sales" and "SALES" count as the same
                 ' location. This check runs before the validity check, so an invalid duplicate
                 ' reports "already exists".
-                If MySolution.Name.ToUpper.Equals(MyDatSource.Name.ToUpper) Then
+                If MySolution.DisplayLocation.ToUpper.Equals(MyDatSource.DisplayLocation.ToUpper) Then
                     MyError = New ApplicationError(ErrorTypeEnum.ApplicationError, ErrorSeverityEnum.Error, 65535, "Solution with this location already exists.", "SolutionClient" _
                    , "SolutionClient " & vbNewLine & "Function: RegisterSolution()")
                     RegisterSolution = False
@@ -334,7 +334,7 @@ Partial Public Class SolutionClient
         Try
             '' Remove Previous Items
             If Not mvarSolutionsNode Is Nothing Then
-                Call RemoveChildNodes(mvarSolutionsNode)
+                mvarSolutionsNode.InnerXml = String.Empty
             End If
 
 
@@ -357,7 +357,7 @@ Partial Public Class SolutionClient
                         '' Update Solutions Node
                         Call mvarSolutionsNode.AppendChild(MySolutionNode)
 
-                        MyCDataSection = mvarDocument.CreateCDataSection(MySolution.Name)
+                        MyCDataSection = mvarDocument.CreateCDataSection(MySolution.DisplayLocation)
                         Call MySolutionNode.AppendChild(MyCDataSection)
 
                     End If

@@ -56,8 +56,8 @@ Partial Public Class SolutionClient
        System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
 
       mvarConfigFile = String.Empty
-      ReadConfigFile()
-      SetupMiscDirectories()
+      ReadConfiguration()
+      ClearMiscDirectories()
 
    End Sub
 #End Region

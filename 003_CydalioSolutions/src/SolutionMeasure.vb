@@ -113,15 +113,15 @@ Public Class SolutionMeasure
                             If currentNode.ChildNodes(0).GetType Is GetType(System.Xml.XmlCDataSection) Then
                                 propertyValue = CType(currentNode.ChildNodes(0), System.Xml.XmlCDataSection).Value
                                 If Not String.IsNullOrEmpty(propertyValue) Then
-                                    ' Compared in upper case, so "session" and "SESSION" both
+                                    ' Compared in upper case, so "server" and "SERVER" both
                                     ' match; an unknown value leaves the scope unchanged.
                                     scopeValue = propertyValue.ToUpper
-                                    If scopeValue = MeasureScopeEnum.Session.ToString.ToUpper Then
-                                        mvarScope = MeasureScopeEnum.Session
-                                    ElseIf scopeValue = MeasureScopeEnum.LocalList.ToString.ToUpper Then
-                                        mvarScope = MeasureScopeEnum.LocalList
-                                    ElseIf scopeValue = MeasureScopeEnum.Calculated.ToString.ToUpper Then
-                                        mvarScope = MeasureScopeEnum.Calculated
+                                    If scopeValue = MeasureScopeEnum.Server.ToString.ToUpper Then
+                                        mvarScope = MeasureScopeEnum.Server
+                                    ElseIf scopeValue = MeasureScopeEnum.UserDefined.ToString.ToUpper Then
+                                        mvarScope = MeasureScopeEnum.UserDefined
+                                    ElseIf scopeValue = MeasureScopeEnum.Undefined.ToString.ToUpper Then
+                                        mvarScope = MeasureScopeEnum.Undefined
                                     End If
                                 End If
                             End If
@@ -140,8 +140,8 @@ Public Class SolutionMeasure
     Public Overloads Function GetCalculatedMeasure(ByRef MyH As MeasureGroup) As Measure
         Dim varReturn As Measure
 
-        ' Always created with Calculated scope, whatever Scope holds.
-        Dim varNewMeasure As New Measure(MyH, MeasureScopeEnum.Calculated)
+        ' Always created with UserDefined scope, whatever Scope holds.
+        Dim varNewMeasure As New Measure(MyH, MeasureScopeEnum.UserDefined)
         varNewMeasure.Name = Me.Name
         ' For example, hierarchy "[Measures]" and name "Margin" give "[Measures].[Margin]".
         varNewMeasure.UniqueName = String.Concat(MyH.Level.Hierarchy.UniqueName, ".[", varNewMeasure.Name, "]")
