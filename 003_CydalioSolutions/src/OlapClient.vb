@@ -31,7 +31,7 @@ Public Class OlapClient
     Public Function RegisterServer(ByRef MyServer As Server, ByRef MyErrorInfo As Common.ErrorInfo.ApplicationError) As Boolean Implements IOlapClient.RegisterServer
 
         Dim MyServerAdded As Boolean
-        Dim MyCheckServer As IServer
+        Dim MyCheckServer As Server
         If Not Me.Servers Is Nothing AndAlso Me.Servers.Count > 0 Then
             For Each MyCheckServer In Me.Servers
                 If MyCheckServer.NetworkName.Equals(MyServer.NetworkName) Then
