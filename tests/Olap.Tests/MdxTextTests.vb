@@ -43,4 +43,20 @@ Public Class MdxTextTests
         Assert.Equal("[Measures].[Sales]", Parameter.TupleExpression)
     End Sub
 
+    <Fact>
+    Public Sub HierarchySet_ListsIncludedMembersAndWrapsVisualTotalsAndFunctions()
+        Dim Set1 As New ParserHierarchy(Nothing)
+        Set1.ParserMembers.Add(New ParserMember("[Date].[Year]", "Year", ParserObjectEnum.Level))
+        Set1.ParserMembers.Add(New ParserMember("[Date].[2024]", "2024", ParserObjectEnum.Member))
+        Assert.Equal("[Date].[Year].MEMBERS ,|[Date].[2024]|", Set1.GetHeirarchyCommand())
+
+        Set1.VisualTotals = True
+        Assert.Equal("VisualTotals|(|{|[Date].[Year].MEMBERS ,|[Date].[2024]||}|)", Set1.GetHeirarchyCommand())
+
+        Set1.VisualTotals = False
+        Set1.ParserFunctions.Add(New ParserFunction With {.FunctionName = "TopCount",
+            .FunctionParameters = New ParserFunctionParameters From {New ParserFunctionParameter With {.ValueExpression = "10", .Expression = "[Measures].[Sales]"}}})
+        Assert.Equal("TopCount|(|{|[Date].[Year].MEMBERS ,|[Date].[2024]||},|10, |[Measures].[Sales]|)|", Set1.GetHeirarchyCommandWithFunction())
+    End Sub
+
 End Class
