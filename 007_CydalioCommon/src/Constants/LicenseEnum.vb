@@ -12,6 +12,12 @@ Namespace Constants
         Professional = 3
         Enterprise = 4
         Trial = 5
+        ClearView_Professional = 6
+        ClearView_Professional_Trial = 7
+        ClearView_Premium = 8
+        ClearView_Premium_Trial = 9
+        ClearView_Starter = 10
+        License = 11
     End Enum
 
 End Namespace
