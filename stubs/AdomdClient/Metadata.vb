@@ -572,6 +572,13 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
+        ''' <summary>The member's property values, as MemberProperties gives them.</summary>
+        Public Shadows ReadOnly Property Properties As MemberPropertyCollection
+            Get
+                Return MemberProperties
+            End Get
+        End Property
+
         Public Function GetChildren(start As Long, count As Long) As MemberCollection
             Return Page(Kids, start, count, Nothing)
         End Function

@@ -65,38 +65,38 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             For Each cube In database.Cubes
                 Select Case rowset.ToUpperInvariant()
                     Case "MDSCHEMA_CUBES"
-                        Yield cube.Properties
+                        Yield cube.SchemaRow()
                     Case "MDSCHEMA_DIMENSIONS"
                         For Each d In cube.DimensionList
-                            Yield d.Properties
+                            Yield d.SchemaRow()
                         Next
                     Case "MDSCHEMA_MEASUREGROUP_DIMENSIONS"
                         For Each d In cube.DimensionList.Where(Function(x) Not x.IsMeasures)
-                            Yield d.Properties
+                            Yield d.SchemaRow()
                         Next
                     Case "MDSCHEMA_HIERARCHIES"
                         For Each h In cube.AllHierarchies()
-                            Yield h.Properties
+                            Yield h.SchemaRow()
                         Next
                     Case "MDSCHEMA_LEVELS"
                         For Each l In cube.AllHierarchies().SelectMany(Function(h) h.LevelList)
-                            Yield l.Properties
+                            Yield l.SchemaRow()
                         Next
                     Case "MDSCHEMA_PROPERTIES"
                         For Each p In cube.AllHierarchies().SelectMany(Function(h) h.LevelList).SelectMany(Function(l) l.PropertyList)
-                            Yield p.Properties
+                            Yield p.SchemaRow()
                         Next
                     Case "MDSCHEMA_MEASURES"
                         For Each m In cube.MeasureList
-                            Yield m.Properties
+                            Yield m.SchemaRow()
                         Next
                     Case "MDSCHEMA_SETS"
                         For Each s In cube.NamedSetList
-                            Yield s.Properties
+                            Yield s.SchemaRow()
                         Next
                     Case "MDSCHEMA_MEMBERS"
                         For Each m In TreeMembers(cube, restrictions)
-                            Yield m.Properties
+                            Yield m.SchemaRow()
                         Next
                     Case "MDSCHEMA_ACTIONS"
                         ' The sample cubes define no actions.
