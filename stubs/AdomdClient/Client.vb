@@ -244,6 +244,11 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             mDatabase = Nothing
         End Sub
 
+        ''' <summary>Closes the connection; an in-process server keeps no session to end or keep.</summary>
+        Public Sub Close(endSession As Boolean)
+            Close()
+        End Sub
+
         Protected Overrides Sub Dispose(disposing As Boolean)
             If disposing Then Close()
             MyBase.Dispose(disposing)
