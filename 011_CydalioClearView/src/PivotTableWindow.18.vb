@@ -50,7 +50,7 @@ Partial Public Class PivotTableWindow
         ' second call would append a second set of items and attach the handler again. Anything
         ' that adds items to the top menu beforehand would stop the other three menus from ever
         ' being filled.
-        If Me.RMInsertFunctionsTop.Items.Count > 0 Then Exit Sub
+        If Me.RSBInsertFunctionsTop.Items.Count > 0 Then Exit Sub
 
         '--------------------- LABELS ------------------------
         RLStaticFunctionsTop = New C1.Win.C1Ribbon.RibbonLabel
@@ -103,28 +103,28 @@ Partial Public Class PivotTableWindow
         ' Layout per menu is 18 items: the static label, 10 static toggles, 4 separators, the
         ' dynamic label and 2 dynamic toggles. Of these, 12 are toggles, and only those get the
         ' click handler below.
-        Me.RMInsertFunctionsTop.Items.Add(Me.RLStaticFunctionsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSumsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsAverageTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RLStaticFunctionsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSumsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsAverageTop)
         ' Separators are created inline and not kept in fields. Any later lookup in Items must
         ' skip them by type, as the wiring loops do.
-        Me.RMInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSeriesTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSetTop)
-        Me.RMInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMaxTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMinTop)
-        Me.RMInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsOccurencesTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSTDDevTop)
-        Me.RMInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsDifferenceTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsRankTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSeriesTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSetTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMaxTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMinTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsOccurencesTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSTDDevTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsDifferenceTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsRankTop)
         ' No separator precedes the dynamic label; the label itself marks where the static group
         ' ends.
-        Me.RMInsertFunctionsTop.Items.Add(Me.RLDynamicFunctionsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsSumsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsAverageTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RLDynamicFunctionsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsSumsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsAverageTop)
 
         '----------------------- BOTTOM ---------------------
         RTBStaticFunctionsSumsBottom = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -151,24 +151,24 @@ Partial Public Class PivotTableWindow
         Me.RTBStaticFunctionsRankBottom.SmallImage = My.Resources.Rank
         Me.RTBDynamicFunctionsSumsBottom.SmallImage = My.Resources.Sum
         Me.RTBDynamicFunctionsAverageBottom.SmallImage = My.Resources.Average
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RLStaticFunctionsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSumsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsAverageBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSeriesBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSetBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMaxBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMinBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsOccurencesBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSTDDevBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsDifferenceBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsRankBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RLDynamicFunctionsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsSumsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsAverageBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RLStaticFunctionsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSumsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsAverageBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSeriesBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSetBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMaxBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMinBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsOccurencesBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSTDDevBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsDifferenceBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsRankBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RLDynamicFunctionsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsSumsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsAverageBottom)
 
         '-------------------- RIGHT ---------------------
         RTBStaticFunctionsSumsRight = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -195,24 +195,24 @@ Partial Public Class PivotTableWindow
         Me.RTBStaticFunctionsRankRight.SmallImage = My.Resources.Rank
         Me.RTBDynamicFunctionsSumsRight.SmallImage = My.Resources.Sum
         Me.RTBDynamicFunctionsAverageRight.SmallImage = My.Resources.Average
-        Me.RMInsertFunctionsRight.Items.Add(Me.RLStaticFunctionsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSumsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsAverageRight)
-        Me.RMInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSeriesRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSetRight)
-        Me.RMInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMaxRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMinRight)
-        Me.RMInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsOccurencesRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSTDDevRight)
-        Me.RMInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsDifferenceRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsRankRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RLDynamicFunctionsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsSumsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsAverageRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RLStaticFunctionsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSumsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsAverageRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSeriesRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSetRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMaxRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMinRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsOccurencesRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSTDDevRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsDifferenceRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsRankRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RLDynamicFunctionsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsSumsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsAverageRight)
 
         '-------------------- LEFT ---------------------
         RTBStaticFunctionsSumsLeft = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -239,24 +239,24 @@ Partial Public Class PivotTableWindow
         Me.RTBStaticFunctionsRankLeft.SmallImage = My.Resources.Rank
         Me.RTBDynamicFunctionsSumsLeft.SmallImage = My.Resources.Sum
         Me.RTBDynamicFunctionsAverageLeft.SmallImage = My.Resources.Average
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RLStaticFunctionsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSumsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsAverageLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSeriesLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSetLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMaxLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMinLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsOccurencesLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSTDDevLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsDifferenceLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsRankLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RLDynamicFunctionsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsSumsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsAverageLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RLStaticFunctionsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSumsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsAverageLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSeriesLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSetLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMaxLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMinLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsOccurencesLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSTDDevLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsDifferenceLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsRankLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RLDynamicFunctionsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsSumsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsAverageLeft)
 
         '-------------------- SHOW MODES ---------------------
         Me.RTBStaticFunctionsSumsTop.Tag = PivotShowMode.SumsTop
@@ -304,7 +304,7 @@ Partial Public Class PivotTableWindow
         Dim c As Object
         ' Wiring runs only after every menu is filled, so only items already in Items are covered.
         ' A toggle added to a menu later gets no handler from here.
-        For Each c In Me.RMInsertFunctionsTop.Items
+        For Each c In Me.RSBInsertFunctionsTop.Items
             ' The comparison is on the exact runtime type, so labels and separators are skipped.
             ' An item whose type derives from RibbonToggleButton would be skipped as well.
             If c.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
@@ -319,7 +319,7 @@ Partial Public Class PivotTableWindow
         ' the four menus share OnInsertFunctionsAs, so the sender is the only thing that
         ' distinguishes one click from another.
         Dim d As Object
-        For Each d In Me.RMInsertFunctionsBottom.Items
+        For Each d In Me.RSBInsertFunctionsBottom.Items
             If d.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(d, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
@@ -327,14 +327,14 @@ Partial Public Class PivotTableWindow
 
         ' This variable is named e but is only the loop item here; it is not an event argument.
         Dim e As Object
-        For Each e In Me.RMInsertFunctionsLeft.Items
+        For Each e In Me.RSBInsertFunctionsLeft.Items
             If e.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(e, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
         Next
 
         Dim f As Object
-        For Each f In Me.RMInsertFunctionsRight.Items
+        For Each f In Me.RSBInsertFunctionsRight.Items
             If f.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(f, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If

@@ -215,14 +215,14 @@ Partial Public Class PivotTableWindow
 
         ' The separator splits None from the Series and Set choices. The Color label then heads
         ' the two pickers.
-        RMDataBars.Items.Add(RLDatabarsType)
-        RMDataBars.Items.Add(RBDataBarsNone)
-        RMDataBars.Items.Add(New RibbonSeparator())
-        RMDataBars.Items.Add(RBDataBarsSeries)
-        RMDataBars.Items.Add(RBDataBarsSet)
-        RMDataBars.Items.Add(RLDatabarsColor)
-        RMDataBars.Items.Add(RCBDataBarsLineColor)
-        RMDataBars.Items.Add(RCBDataBarsFillColor)
+        RSBDatabars.Items.Add(RLDatabarsType)
+        RSBDatabars.Items.Add(RBDataBarsNone)
+        RSBDatabars.Items.Add(New RibbonSeparator())
+        RSBDatabars.Items.Add(RBDataBarsSeries)
+        RSBDatabars.Items.Add(RBDataBarsSet)
+        RSBDatabars.Items.Add(RLDatabarsColor)
+        RSBDatabars.Items.Add(RCBDataBarsLineColor)
+        RSBDatabars.Items.Add(RCBDataBarsFillColor)
 
         AddHandler RBDataBarsNone.Click, AddressOf OnSelectedDataBars
         AddHandler RBDataBarsSeries.Click, AddressOf OnSelectedDataBars
@@ -252,12 +252,12 @@ Partial Public Class PivotTableWindow
         RBIconSetsView.Name = "RBIconSetsView"
         RBIconSetsView.Text = "View"
 
-        RMIconSets.Items.Add(RBIconSetsNone)
-        RMIconSets.Items.Add(New RibbonSeparator())
-        RMIconSets.Items.Add(RBIconSetsSeries)
-        RMIconSets.Items.Add(RBIconSetsSet)
-        RMIconSets.Items.Add(New RibbonSeparator())
-        RMIconSets.Items.Add(RBIconSetsView)
+        RBIconSets.Items.Add(RBIconSetsNone)
+        RBIconSets.Items.Add(New RibbonSeparator())
+        RBIconSets.Items.Add(RBIconSetsSeries)
+        RBIconSets.Items.Add(RBIconSetsSet)
+        RBIconSets.Items.Add(New RibbonSeparator())
+        RBIconSets.Items.Add(RBIconSetsView)
 
         ' View shares OnSelectedIconSets with the three toggles even though it has no pressed
         ' state.

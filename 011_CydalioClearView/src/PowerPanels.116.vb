@@ -44,11 +44,11 @@ Partial Public Class PowerPanels
 
         ' The licence ribbon shows only while the product is not activated, and the help ribbon
         ' follows the same state.
-        Me.RBLicense.Visible = Not IsActivated()
+        Me.RBActivatePowerPanel.Visible = Not IsActivated()
 
-        If Me.RBLicense.Visible Then
+        If Me.RBActivatePowerPanel.Visible Then
 
-            Me.Ribbon356Help.Visible = True
+            Me.RLActivation.Visible = True
 
             mFeaturesTimeTrail = ModuleMain.KeyActivationData
 
@@ -61,12 +61,12 @@ Partial Public Class PowerPanels
                 ' day.
                 mDiff = mFeaturesTimeTrail.KeyEndDate.Subtract(mFeaturesTimeTrailDate)
                 mFeaturesTimeTrailDays = mDiff.Days
-                Me.RPFeaturesTimeTrialDate.Text = (mFeaturesTimeTrailDays.ToString & " days left")
+                Me.RLActivation.Text = (mFeaturesTimeTrailDays.ToString & " days left")
             End If
 
         Else
 
-            Me.Ribbon356Help.Visible = False
+            Me.RLActivation.Visible = False
 
         End If
 
@@ -92,13 +92,13 @@ Partial Public Class PowerPanels
 
         ' Key information is retrieved before IsActivated is checked, so the ribbons reflect the
         ' key as it stands after this click.
-        RetrieveKeyInformation()
+        ModuleMain.Activate()
 
-        Me.RBLicense.Visible = Not IsActivated()
+        Me.RBActivatePowerPanel.Visible = Not IsActivated()
 
-        If Me.RBLicense.Visible Then
+        If Me.RBActivatePowerPanel.Visible Then
 
-            Me.Ribbon356Help.Visible = True
+            Me.RLActivation.Visible = True
 
             mFeaturesTimeTrail = ModuleMain.KeyActivationData
 
@@ -108,12 +108,12 @@ Partial Public Class PowerPanels
                 mFeaturesTimeTrailDate = dt.Date
                 mDiff = mFeaturesTimeTrail.KeyEndDate.Subtract(mFeaturesTimeTrailDate)
                 mFeaturesTimeTrailDays = mDiff.Days
-                Me.RPFeaturesTimeTrialDate.Text = (mFeaturesTimeTrailDays.ToString & " days left")
+                Me.RLActivation.Text = (mFeaturesTimeTrailDays.ToString & " days left")
             End If
 
         Else
 
-            Me.Ribbon356Help.Visible = False
+            Me.RLActivation.Visible = False
 
         End If
 
@@ -140,12 +140,12 @@ Partial Public Class PowerPanels
 
             Me.SolutionsSource.Dock = DockStyle.Fill
 
-            Me.SolutionsNE.Controls.Add(Me.SolutionsSource)
+            Me.C1PanelSolutions.Controls.Add(Me.SolutionsSource)
 
-            Me.SolutionsNE.Button.Image = Me.ImageList32.Images(23)
-            Me.SolutionsNE.Button.SmallImage = Me.ImageList16.Images(23)
-            Me.SolutionsNE.Button.Text = CaptionSolutions
-            Me.SolutionsNE.Button.ToolTipText = CaptionSolutions
+            Me.C1PanelSolutions.Button.Image = Me.ImageList32.Images(23)
+            Me.C1PanelSolutions.Button.SmallImage = Me.ImageList16.Images(23)
+            Me.C1PanelSolutions.Button.Text = CaptionSolutions
+            Me.C1PanelSolutions.Button.ToolTipText = CaptionSolutions
 
             Me.SolutionsSource.Initialise()
 
@@ -157,12 +157,12 @@ Partial Public Class PowerPanels
 
             Me.ReportServersSource.Dock = DockStyle.Fill
 
-            Me.ReportServersNE.Controls.Add(Me.ReportServersSource)
+            Me.C1PanelReportingServices.Controls.Add(Me.ReportServersSource)
 
-            Me.ReportServersNE.Button.Image = Me.ImageList32.Images(6)
-            Me.ReportServersNE.Button.SmallImage = Me.ImageList16.Images(107)
-            Me.ReportServersNE.Button.Text = CaptionReportServers
-            Me.ReportServersNE.Button.ToolTipText = CaptionReportServers
+            Me.C1PanelReportingServices.Button.Image = Me.ImageList32.Images(6)
+            Me.C1PanelReportingServices.Button.SmallImage = Me.ImageList16.Images(107)
+            Me.C1PanelReportingServices.Button.Text = CaptionReportServers
+            Me.C1PanelReportingServices.Button.ToolTipText = CaptionReportServers
 
             Me.ReportServersSource.Initialise()
 
@@ -174,12 +174,12 @@ Partial Public Class PowerPanels
 
             Me.RepositoriesSource.Dock = DockStyle.Fill
 
-            Me.RepositoriesNE.Controls.Add(Me.RepositoriesSource)
+            Me.C1PanelRepository.Controls.Add(Me.RepositoriesSource)
 
-            Me.RepositoriesNE.Button.Image = Me.ImageList32.Images(25)
-            Me.RepositoriesNE.Button.SmallImage = Me.ImageList16.Images(1)
-            Me.RepositoriesNE.Button.Text = CaptionRepositories
-            Me.RepositoriesNE.Button.ToolTipText = CaptionRepositories
+            Me.C1PanelRepository.Button.Image = Me.ImageList32.Images(25)
+            Me.C1PanelRepository.Button.SmallImage = Me.ImageList16.Images(1)
+            Me.C1PanelRepository.Button.Text = CaptionRepositories
+            Me.C1PanelRepository.Button.ToolTipText = CaptionRepositories
 
         End If
 
@@ -190,16 +190,16 @@ Partial Public Class PowerPanels
 #Region "ObjectExplorer"
     Private Sub ObjectExplorer_CollapseButtonClick(ByVal sender As Object, ByVal e As CancelEventArgs)
 
-        Me.ReportServerExplorer.Collapsed = Not Me.ObjectExplorer.Collapsed
+        Me.ObjectExplorer.Collapsed = Not Me.ObjectExplorer.Collapsed
 
         ' The first matching page wins. If no known page is selected, the collapsed caption keeps
         ' its old text.
         Select Case True
-            Case Me.ObjectExplorer.SelectedElement Is Me.SolutionsNE
+            Case Me.ObjectExplorer.SelectedElement Is Me.C1PanelSolutions
                 Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionSolutions
-            Case Me.ObjectExplorer.SelectedElement Is Me.ReportServersNE
+            Case Me.ObjectExplorer.SelectedElement Is Me.C1PanelReportingServices
                 Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionReportServers
-            Case Me.ObjectExplorer.SelectedElement Is Me.RepositoriesNE
+            Case Me.ObjectExplorer.SelectedElement Is Me.C1PanelRepository
                 Me.ObjectExplorer.CollapsedBarText = "NavBarCollapsedBarText:" & CaptionRepositories
         End Select
 
@@ -257,7 +257,7 @@ Partial Public Class PowerPanels
         ' lists.
         Me.PrepareNavigationPages()
 
-        Me.InitialiseNewDashboardButtons(Me.RBNewDashboard)
+        Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
 
         mvarCmdArgs = MyCmdArgs
 

@@ -99,8 +99,8 @@ Partial Public Class PowerPanels
     With myDockDocument
       .TabCaption = "Dashboard"
     End With
-    Me.C1DockingReport.Controls.Add(myDockDocument)
-    Me.C1DockingReport.SelectedTab = myDockDocument
+    Me.DockingTabFill.Controls.Add(myDockDocument)
+    Me.DockingTabFill.SelectedTab = myDockDocument
     IsDocumentChanged = False
   End Sub
 
@@ -146,8 +146,8 @@ Partial Public Class PowerPanels
         With myDockDocument
           .TabCaption = "Dashboard"
         End With
-        Me.C1DockingReport.Controls.Add(myDockDocument)
-        Me.C1DockingReport.SelectedTab = myDockDocument
+        Me.DockingTabFill.Controls.Add(myDockDocument)
+        Me.DockingTabFill.SelectedTab = myDockDocument
         IsDocumentChanged = False
 
       Case myButton.Parent Is Me.rsBtnNewSheetParent
@@ -279,8 +279,8 @@ Partial Public Class PowerPanels
       With myDockDocument
         .TabCaption = "New Report"
       End With
-      Me.C1DockingReport.Controls.Add(myDockDocument)
-      Me.C1DockingReport.SelectedTab = myDockDocument
+      Me.DockingTabFill.Controls.Add(myDockDocument)
+      Me.DockingTabFill.SelectedTab = myDockDocument
       IsDocumentChanged = False
       ' Called after the tab is added and selected.
       myDockDocument.Activate()

@@ -10,11 +10,11 @@ Partial Public Class PowerPanels
 
 #Region "Ribbon"
     Private Sub PrepareConditionalMenus()
-        ' Once RSBException holds any item, the menus are taken as built and the whole method is
+        ' Once RSBExceptionsAnalysis holds any item, the menus are taken as built and the whole method is
         ' skipped. Running it again would add every entry a second time and attach each handler
         ' again, so one click would fire its action twice. Anything else that adds items to
-        ' RSBException before this runs would stop all four menus from being built.
-        If Me.RSBException.Items.Count > 0 Then
+        ' RSBExceptionsAnalysis before this runs would stop all four menus from being built.
+        If Me.RSBExceptionsAnalysis.Items.Count > 0 Then
             Exit Sub
         End If
 
@@ -39,19 +39,19 @@ Partial Public Class PowerPanels
 
         ' The order of the adds is the order shown in the drop-down. Each label heads the buttons
         ' that follow it, so a new entry belongs after its own label.
-        Me.RSBException.Items.Add(Me.RLExceptionTop)
-        Me.RSBException.Items.Add(Me.RBExceptionTop10Items)
-        Me.RSBException.Items.Add(Me.RBExceptionTop25Items)
-        Me.RSBException.Items.Add(Me.RBExceptionTop10Percent)
-        Me.RSBException.Items.Add(Me.RBExceptionTop25Percent)
-        Me.RSBException.Items.Add(Me.RLExceptionBottom)
-        Me.RSBException.Items.Add(Me.RBExceptionBottom10Items)
-        Me.RSBException.Items.Add(Me.RBExceptionBottom25Items)
-        Me.RSBException.Items.Add(Me.RBExceptionBottom10Percent)
-        Me.RSBException.Items.Add(Me.RBExceptionBottom25Percent)
-        Me.RSBException.Items.Add(Me.RLExceptionAverage)
-        Me.RSBException.Items.Add(Me.RBExceptionAverageAbove)
-        Me.RSBException.Items.Add(Me.RBExceptionAverageBelow)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RLExceptionTop)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionTop10Items)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionTop25Items)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionTop10Percent)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionTop25Percent)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RLExceptionBottom)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionBottom10Items)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionBottom25Items)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionBottom10Percent)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionBottom25Percent)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RLExceptionAverage)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionAverageAbove)
+        Me.RSBExceptionsAnalysis.Items.Add(Me.RBExceptionAverageBelow)
 
         ' Each Name repeats its field name; keep the two in step when renaming.
         Me.RLExceptionTop.Name = "RLExceptionTop"
@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
         ' The split button and its button part both lead to the general OnCreateException. The
         ' fixed top, bottom and average entries below share OnCreateExceptionDirect instead.
         AddHandler Me.RBException.Click, AddressOf Me.OnCreateException
-        AddHandler Me.RSBException.Click, AddressOf Me.OnCreateException
+        AddHandler Me.RSBExceptionsAnalysis.Click, AddressOf Me.OnCreateException
         ' The same handler serves ten buttons, so any change to their Name or Text values should
         ' be checked against OnCreateExceptionDirect.
         AddHandler Me.RBExceptionTop10Items.Click, AddressOf Me.OnCreateExceptionDirect
@@ -200,15 +200,15 @@ Partial Public Class PowerPanels
 
         ' Type label, None, a separator, then Series and Sets, followed by the colour label and
         ' its two pickers.
-        Me.RMDataBars.Items.Add(Me.RLDatabarsType)
-        Me.RMDataBars.Items.Add(Me.RBDataBarsNone)
-        Me.RMDataBars.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMDataBars.Items.Add(Me.RBDataBarsSeries)
-        Me.RMDataBars.Items.Add(Me.RBDataBarsSet)
+        Me.RSBDatabars.Items.Add(Me.RLDatabarsType)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsNone)
+        Me.RSBDatabars.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsSeries)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsSet)
         ' This single label heads both colour pickers.
-        Me.RMDataBars.Items.Add(Me.RLDatabarsColor)
-        Me.RMDataBars.Items.Add(Me.RCBDataBarsLineColor)
-        Me.RMDataBars.Items.Add(Me.RCBDataBarsFillColor)
+        Me.RSBDatabars.Items.Add(Me.RLDatabarsColor)
+        Me.RSBDatabars.Items.Add(Me.RCBDataBarsLineColor)
+        Me.RSBDatabars.Items.Add(Me.RCBDataBarsFillColor)
 
         AddHandler Me.RBDataBarsNone.Click, AddressOf Me.OnSelectedDataBars
         AddHandler Me.RBDataBarsSeries.Click, AddressOf Me.OnSelectedDataBars
@@ -241,13 +241,13 @@ Partial Public Class PowerPanels
         Me.RBIconSetsView.Name = "RBIconSetsView"
         Me.RBIconSetsView.Text = ""
 
-        Me.RMIconSets.Items.Add(Me.RBIconSetsNone)
-        Me.RMIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMIconSets.Items.Add(Me.RBIconSetsSeries)
-        Me.RMIconSets.Items.Add(Me.RBIconSetsSet)
-        Me.RMIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsNone)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsSeries)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsSet)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
         ' The second separator keeps View apart from the three choices above it.
-        Me.RMIconSets.Items.Add(Me.RBIconSetsView)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsView)
 
         AddHandler Me.RBIconSetsNone.Click, AddressOf Me.OnSelectedIconSets
         AddHandler Me.RBIconSetsSeries.Click, AddressOf Me.OnSelectedIconSets

@@ -33,7 +33,7 @@ Partial Public Class PowerPanels
 
         ' Any existing item, even a separator, counts as already built. Without this guard a
         ' second call would add a second set of buttons and attach the click handler again.
-        isAlreadyCreated = (Me.RTBGraphDataLabels.Items.Count > 0)
+        isAlreadyCreated = (Me.RMGraphDataLabels.Items.Count > 0)
         If isAlreadyCreated Then Return
 
         ' These fields stay Nothing until this method has run once.
@@ -65,20 +65,20 @@ Partial Public Class PowerPanels
 
         ' The menu shows None, a separator, Auto with the eight directions, a separator, then
         ' Orthogonal and Radial. Only this Add order sets what the user sees.
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNone)
-        Me.RTBGraphDataLabels.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsAuto)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsEast)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorth)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorthEast)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorthWest)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouth)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouthEast)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouthWest)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsWest)
-        Me.RTBGraphDataLabels.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsOrthogonal)
-        Me.RTBGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsRadial)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNone)
+        Me.RMGraphDataLabels.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsAuto)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsEast)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorth)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorthEast)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsNorthWest)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouth)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouthEast)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsSouthWest)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsWest)
+        Me.RMGraphDataLabels.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsOrthogonal)
+        Me.RMGraphDataLabels.Items.Add(Me.RTBGraphDataLabelsRadial)
 
         ' All twelve buttons share one handler, so OnRBGraph2dDataLabels has to tell them apart
         ' through the sender.

@@ -27,7 +27,7 @@ Partial Public Class PowerPanels
 
     ' #Region "Populate Margins"
 
-    If rgMargins.Items.Count = 0 Then
+    If RGPageMargins.Items.Count = 0 Then
       Try
         rnbMarginsTop = New C1.Win.C1Ribbon.RibbonNumericBox
         rnbMarginsRight = New C1.Win.C1Ribbon.RibbonNumericBox
@@ -36,13 +36,13 @@ Partial Public Class PowerPanels
 
         ' The order of adds sets the display order: top and left come before the separator,
         ' right and bottom after it.
-        rgMargins.Items.Add(rnbMarginsTop)
-        rgMargins.Items.Add(rnbMarginsLeft)
-        rgMargins.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        rgMargins.Items.Add(rnbMarginsRight)
-        rgMargins.Items.Add(rnbMarginsBottom)
-        rgMargins.Name = "RGPageMargins"
-        rgMargins.Text = "Margins"
+        RGPageMargins.Items.Add(rnbMarginsTop)
+        RGPageMargins.Items.Add(rnbMarginsLeft)
+        RGPageMargins.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        RGPageMargins.Items.Add(rnbMarginsRight)
+        RGPageMargins.Items.Add(rnbMarginsBottom)
+        RGPageMargins.Name = "RGPageMargins"
+        RGPageMargins.Text = "Margins"
 
         rnbMarginsTop.SmallImage = My.Resources.MarginTop
         rnbMarginsTop.Name = "RNBMarginsTop"

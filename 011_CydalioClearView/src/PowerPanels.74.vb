@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
 
         ' Only the Top menu is checked because it is always filled first. Once Top has items, the
         ' whole setup is taken as done and all four menus are skipped.
-        If Me.RMInsertFunctionsTop.Items.Count > 0 Then Exit Sub
+        If Me.RSBInsertFunctionsTop.Items.Count > 0 Then Exit Sub
 
         ' The section labels are fields rather than locals so they stay reachable outside this
         ' method. Each menu gets its own label instance.
@@ -82,32 +82,32 @@ Partial Public Class PowerPanels
         ' The order of Items.Add is the order shown in the menu. Separators split the static
         ' buttons into pairs: sums and average, the two percentages, max and min, occurrences and
         ' deviation. Difference and rank come last, with no separator before the graphs label.
-        Me.RMInsertFunctionsTop.Items.Add(Me.RLStaticFunctionsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSumsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsAverageTop)
-        Me.RMInsertFunctionsTop.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSeriesTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSetTop)
-        Me.RMInsertFunctionsTop.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMaxTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMinTop)
-        Me.RMInsertFunctionsTop.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsOccurencesTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSTDDevTop)
-        Me.RMInsertFunctionsTop.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsDifferenceTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsRankTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RLStaticFunctionsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSumsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsAverageTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSeriesTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsPercentInSetTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMaxTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsMinTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsOccurencesTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSTDDevTop)
+        Me.RSBInsertFunctionsTop.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsDifferenceTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsRankTop)
         ' The graphs label is a local, so after this method it can only be reached through the
         ' menu's Items. A new one is made for each menu.
         MyGraphsLabelTop = New RibbonLabel()
         MyGraphsLabelTop.Text = "Graphs"
-        Me.RMInsertFunctionsTop.Items.Add(MyGraphsLabelTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSparklinesTop)
+        Me.RSBInsertFunctionsTop.Items.Add(MyGraphsLabelTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBStaticFunctionsSparklinesTop)
         ' The dynamic section follows the sparklines button. It has no separator before it; only
         ' its label sets it apart.
-        Me.RMInsertFunctionsTop.Items.Add(Me.RLDynamicFunctionsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsSumsTop)
-        Me.RMInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsAverageTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RLDynamicFunctionsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsSumsTop)
+        Me.RSBInsertFunctionsTop.Items.Add(Me.RTBDynamicFunctionsAverageTop)
 
         '-- Bottom
         Me.RTBStaticFunctionsSumsBottom = New RibbonToggleButton()
@@ -138,29 +138,29 @@ Partial Public Class PowerPanels
         Me.RTBDynamicFunctionsAverageBottom.Text = ""
         ' The Bottom menu repeats the Top layout item for item. Any change to the order or
         ' grouping must be made in all four menus to keep them identical.
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RLStaticFunctionsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSumsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsAverageBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSeriesBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSetBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMaxBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMinBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsOccurencesBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSTDDevBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsDifferenceBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsRankBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RLStaticFunctionsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSumsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsAverageBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSeriesBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsPercentInSetBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMaxBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsMinBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsOccurencesBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSTDDevBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsDifferenceBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsRankBottom)
         ' This is a separate graphs label instance for the Bottom menu; the Top one is not reused.
         MyGraphsLabelBottom = New RibbonLabel()
         MyGraphsLabelBottom.Text = "Graphs"
-        Me.RMInsertFunctionsBottom.Items.Add(MyGraphsLabelBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSparklinesBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RLDynamicFunctionsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsSumsBottom)
-        Me.RMInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsAverageBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(MyGraphsLabelBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBStaticFunctionsSparklinesBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RLDynamicFunctionsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsSumsBottom)
+        Me.RSBInsertFunctionsBottom.Items.Add(Me.RTBDynamicFunctionsAverageBottom)
 
         '-- Right
         Me.RTBStaticFunctionsSumsRight = New RibbonToggleButton()
@@ -191,28 +191,28 @@ Partial Public Class PowerPanels
         Me.RTBDynamicFunctionsAverageRight.Text = ""
         ' The Right menu is built before the Left one, but the build order has no effect, because
         ' each menu is filled only from its own buttons.
-        Me.RMInsertFunctionsRight.Items.Add(Me.RLStaticFunctionsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSumsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsAverageRight)
-        Me.RMInsertFunctionsRight.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSeriesRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSetRight)
-        Me.RMInsertFunctionsRight.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMaxRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMinRight)
-        Me.RMInsertFunctionsRight.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsOccurencesRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSTDDevRight)
-        Me.RMInsertFunctionsRight.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsDifferenceRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsRankRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RLStaticFunctionsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSumsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsAverageRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSeriesRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsPercentInSetRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMaxRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsMinRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsOccurencesRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSTDDevRight)
+        Me.RSBInsertFunctionsRight.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsDifferenceRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsRankRight)
         MyGraphsLabelRight = New RibbonLabel()
         MyGraphsLabelRight.Text = "Graphs"
-        Me.RMInsertFunctionsRight.Items.Add(MyGraphsLabelRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSparklinesRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RLDynamicFunctionsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsSumsRight)
-        Me.RMInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsAverageRight)
+        Me.RSBInsertFunctionsRight.Items.Add(MyGraphsLabelRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBStaticFunctionsSparklinesRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RLDynamicFunctionsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsSumsRight)
+        Me.RSBInsertFunctionsRight.Items.Add(Me.RTBDynamicFunctionsAverageRight)
 
         '-- Left
         Me.RTBStaticFunctionsSumsLeft = New RibbonToggleButton()
@@ -241,29 +241,29 @@ Partial Public Class PowerPanels
         Me.RTBStaticFunctionsSparklinesLeft.Text = "Sparklines"
         Me.RTBDynamicFunctionsSumsLeft.Text = ""
         Me.RTBDynamicFunctionsAverageLeft.Text = ""
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RLStaticFunctionsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSumsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsAverageLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSeriesLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSetLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMaxLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMinLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsOccurencesLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSTDDevLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(New RibbonSeparator())
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsDifferenceLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsRankLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RLStaticFunctionsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSumsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsAverageLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSeriesLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsPercentInSetLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMaxLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsMinLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsOccurencesLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSTDDevLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(New RibbonSeparator())
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsDifferenceLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsRankLeft)
         ' This is a separate graphs label instance for the Left menu.
         MyGraphsLabelLeft = New RibbonLabel()
         MyGraphsLabelLeft.Text = "Graphs"
-        Me.RMInsertFunctionsLeft.Items.Add(MyGraphsLabelLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSparklinesLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RLDynamicFunctionsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsSumsLeft)
-        Me.RMInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsAverageLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(MyGraphsLabelLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBStaticFunctionsSparklinesLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RLDynamicFunctionsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsSumsLeft)
+        Me.RSBInsertFunctionsLeft.Items.Add(Me.RTBDynamicFunctionsAverageLeft)
 
         '-- Show modes
         Me.RTBStaticFunctionsSumsTop.Tag = PivotShowMode.SumsTop
@@ -314,7 +314,7 @@ Partial Public Class PowerPanels
         Me.RTBStaticFunctionsSparklinesRight.Tag = PivotShowMode.SparklinesRight
 
         '-- Handlers
-        For Each MyItem As Object In Me.RMInsertFunctionsTop.Items
+        For Each MyItem As Object In Me.RSBInsertFunctionsTop.Items
             ' The exact-type test skips labels and separators. It would also skip any subclass of
             ' RibbonToggleButton, which would then get no handler.
             If MyItem.GetType() Is GetType(RibbonToggleButton) Then
@@ -323,19 +323,19 @@ Partial Public Class PowerPanels
         Next
         ' The same wiring runs for each of the four menus. Whatever a menu holds at this point is
         ' covered, including both dynamic buttons.
-        For Each MyItem As Object In Me.RMInsertFunctionsBottom.Items
+        For Each MyItem As Object In Me.RSBInsertFunctionsBottom.Items
             If MyItem.GetType() Is GetType(RibbonToggleButton) Then
                 AddHandler CType(MyItem, RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
         Next
         ' The Left menu is wired before the Right, which is the reverse of the build order. The
         ' handler order has no effect, since each button is wired exactly once.
-        For Each MyItem As Object In Me.RMInsertFunctionsLeft.Items
+        For Each MyItem As Object In Me.RSBInsertFunctionsLeft.Items
             If MyItem.GetType() Is GetType(RibbonToggleButton) Then
                 AddHandler CType(MyItem, RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
         Next
-        For Each MyItem As Object In Me.RMInsertFunctionsRight.Items
+        For Each MyItem As Object In Me.RSBInsertFunctionsRight.Items
             If MyItem.GetType() Is GetType(RibbonToggleButton) Then
                 AddHandler CType(MyItem, RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If

@@ -873,6 +873,9 @@ Partial Public Class PowerPanels
     Friend WithEvents SolutionsSource As SolutionSource
     Friend WithEvents ReportServersSource As RSSource
     Friend WithEvents RepositoriesSource As RepositorySource
+    Private Const CaptionSolutions As String = "Solutions"
+    Private Const CaptionReportServers As String = "Report Servers"
+    Private Const CaptionRepositories As String = "Repositories"
     Private mvarFormatString As String
     Private mvarPivotQueryFunctionClient As Cydalio.Connectors.Olap.PivotQueryFunctionClient
     Private mvarDAXFunctionsClient As Cydalio.Connectors.Olap.DAXFunctionsClient

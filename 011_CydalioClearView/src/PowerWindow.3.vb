@@ -225,16 +225,16 @@ Partial Public Class PowerWindow
         RCBDataBarsFillColor.Name = "RCBDataBarsFillColor"
         RCBDataBarsFillColor.Text = "Fill Color"
 
-        Me.RMDataBars.Items.Add(RLDatabarsType)
-        Me.RMDataBars.Items.Add(RBDataBarsNone)
+        Me.RSBDatabars.Items.Add(RLDatabarsType)
+        Me.RSBDatabars.Items.Add(RBDataBarsNone)
         ' This separator splits the off state from the two display modes. Moving items changes
         ' which side each lands on.
-        Me.RMDataBars.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMDataBars.Items.Add(RBDataBarsSeries)
-        Me.RMDataBars.Items.Add(RBDataBarsSet)
-        Me.RMDataBars.Items.Add(RLDatabarsColor)
-        Me.RMDataBars.Items.Add(RCBDataBarsLineColor)
-        Me.RMDataBars.Items.Add(RCBDataBarsFillColor)
+        Me.RSBDatabars.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBDatabars.Items.Add(RBDataBarsSeries)
+        Me.RSBDatabars.Items.Add(RBDataBarsSet)
+        Me.RSBDatabars.Items.Add(RLDatabarsColor)
+        Me.RSBDatabars.Items.Add(RCBDataBarsLineColor)
+        Me.RSBDatabars.Items.Add(RCBDataBarsFillColor)
 
         AddHandler RBDataBarsNone.Click, AddressOf Me.OnSelectedDataBars
         AddHandler RBDataBarsSeries.Click, AddressOf Me.OnSelectedDataBars
@@ -266,12 +266,12 @@ Partial Public Class PowerWindow
         RBIconSetsView.Name = "RBIconSetsView"
         RBIconSetsView.Text = "View"
 
-        Me.RMIconSets.Items.Add(RBIconSetsNone)
-        Me.RMIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMIconSets.Items.Add(RBIconSetsSeries)
-        Me.RMIconSets.Items.Add(RBIconSetsSet)
-        Me.RMIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RMIconSets.Items.Add(RBIconSetsView)
+        Me.RBIconSets.Items.Add(RBIconSetsNone)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RBIconSets.Items.Add(RBIconSetsSeries)
+        Me.RBIconSets.Items.Add(RBIconSetsSet)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RBIconSets.Items.Add(RBIconSetsView)
 
         AddHandler RBIconSetsNone.Click, AddressOf Me.OnSelectedIconSets
         AddHandler RBIconSetsSeries.Click, AddressOf Me.OnSelectedIconSets

@@ -177,11 +177,11 @@ Partial Public Class PowerWindow
         Me.RMExceptViewException.Enabled = (Me.RMExceptViewException.Items.Count > 0)
 
         ' The data bar and icon set menus follow the enable state of ConditionalFormatEnable.
-        Me.RMDataBars.Enabled = Me.ConditionalFormatEnable.Enabled
-        Me.RMIconSets.Enabled = Me.ConditionalFormatEnable.Enabled
+        Me.RSBDatabars.Enabled = Me.ConditionalFormatEnable.Enabled
+        Me.RBIconSets.Enabled = Me.ConditionalFormatEnable.Enabled
 
         'DATA BARS
-        If Me.RMDataBars.Enabled Then
+        If Me.RSBDatabars.Enabled Then
 
             ' AppliesTo holds a single value, so at most one of None, Series or Set is shown
             ' pressed.
@@ -204,7 +204,7 @@ Partial Public Class PowerWindow
         End If
 
         'ICON SETS
-        If Me.RMIconSets.Enabled Then
+        If Me.RBIconSets.Enabled Then
 
             ' When icon sets are not allowed, each button is disabled and unpressed, whatever
             ' AppliesTo holds.
@@ -229,8 +229,8 @@ Partial Public Class PowerWindow
 
         End If
 
-        Me.RMDataBars.Tag = MyPivotMeasure
-        Me.RMIconSets.Tag = MyPivotMeasure
+        Me.RSBDatabars.Tag = MyPivotMeasure
+        Me.RBIconSets.Tag = MyPivotMeasure
 
     End Sub
 

@@ -31,7 +31,7 @@ Partial Public Class PowerWindow
         Dim itemTop, itemBottom, itemLeft, itemRight As Object
         '
         'menus are prepared only once
-        If RMInsertFunctionsAsTop.Items.Count > 0 Then
+        If RSBInsertFunctionsTop.Items.Count > 0 Then
             ' Only the top menu is checked, so all four menus are treated as filled or empty
             ' together. Without this early exit, a second call would add a second set of items and
             ' attach OnInsertFunctionsAs again, so the buttons built in the first call would stay
@@ -93,33 +93,33 @@ Partial Public Class PowerWindow
         ' split by separators (percent in series/set, max/min, occurrences/deviation,
         ' difference/rank), then Graphs with Sparklines, then the dynamic label with its two
         ' buttons.
-        RMInsertFunctionsAsTop.Items.Add(RLStaticFunctionsTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsSumsTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsAverageTop)
+        RSBInsertFunctionsTop.Items.Add(RLStaticFunctionsTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsSumsTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsAverageTop)
         ' Separators are created inline and are not kept in fields, so the only way to reach them
         ' later is through the menu's Items.
-        RMInsertFunctionsAsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsPercentInSeriesTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsPercentInSetTop)
-        RMInsertFunctionsAsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsMaxTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsMinTop)
-        RMInsertFunctionsAsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsOccurencesTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsSTDDevTop)
-        RMInsertFunctionsAsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsDifferenceTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsRankTop)
+        RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsPercentInSeriesTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsPercentInSetTop)
+        RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsMaxTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsMinTop)
+        RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsOccurencesTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsSTDDevTop)
+        RSBInsertFunctionsTop.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsDifferenceTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsRankTop)
         ' The Graphs label is a local, not a field, so after this method it can be reached only
         ' through the menu's Items.
         graphsLabelTop = New C1.Win.C1Ribbon.RibbonLabel()
         graphsLabelTop.Text = "Graphs"
-        RMInsertFunctionsAsTop.Items.Add(graphsLabelTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBStaticFunctionsSparklinesTop)
+        RSBInsertFunctionsTop.Items.Add(graphsLabelTop)
+        RSBInsertFunctionsTop.Items.Add(RTBStaticFunctionsSparklinesTop)
         ' The dynamic label comes straight after Sparklines with no separator in between.
-        RMInsertFunctionsAsTop.Items.Add(RLDynamicFunctionsTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBDynamicFunctionsSumsTop)
-        RMInsertFunctionsAsTop.Items.Add(RTBDynamicFunctionsAverageTop)
+        RSBInsertFunctionsTop.Items.Add(RLDynamicFunctionsTop)
+        RSBInsertFunctionsTop.Items.Add(RTBDynamicFunctionsSumsTop)
+        RSBInsertFunctionsTop.Items.Add(RTBDynamicFunctionsAverageTop)
         '
         'bottom
         RTBStaticFunctionsSumsBottom = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -150,28 +150,28 @@ Partial Public Class PowerWindow
         RTBStaticFunctionsSparklinesBottom.Text = "Sparklines"
         RTBDynamicFunctionsSumsBottom.Text = SumsCaption
         RTBDynamicFunctionsAverageBottom.Text = AverageCaption
-        RMInsertFunctionsAsBottom.Items.Add(RLStaticFunctionsBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsSumsBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsAverageBottom)
-        RMInsertFunctionsAsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsPercentInSeriesBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsPercentInSetBottom)
-        RMInsertFunctionsAsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsMaxBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsMinBottom)
-        RMInsertFunctionsAsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsOccurencesBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsSTDDevBottom)
-        RMInsertFunctionsAsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsDifferenceBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsRankBottom)
+        RSBInsertFunctionsBottom.Items.Add(RLStaticFunctionsBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsSumsBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsAverageBottom)
+        RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsPercentInSeriesBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsPercentInSetBottom)
+        RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsMaxBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsMinBottom)
+        RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsOccurencesBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsSTDDevBottom)
+        RSBInsertFunctionsBottom.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsDifferenceBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsRankBottom)
         graphsLabelBottom = New C1.Win.C1Ribbon.RibbonLabel()
         graphsLabelBottom.Text = "Graphs"
-        RMInsertFunctionsAsBottom.Items.Add(graphsLabelBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBStaticFunctionsSparklinesBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RLDynamicFunctionsBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBDynamicFunctionsSumsBottom)
-        RMInsertFunctionsAsBottom.Items.Add(RTBDynamicFunctionsAverageBottom)
+        RSBInsertFunctionsBottom.Items.Add(graphsLabelBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBStaticFunctionsSparklinesBottom)
+        RSBInsertFunctionsBottom.Items.Add(RLDynamicFunctionsBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBDynamicFunctionsSumsBottom)
+        RSBInsertFunctionsBottom.Items.Add(RTBDynamicFunctionsAverageBottom)
         '
         'right
         RTBStaticFunctionsSumsRight = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -202,28 +202,28 @@ Partial Public Class PowerWindow
         RTBStaticFunctionsSparklinesRight.Text = "Sparklines"
         RTBDynamicFunctionsSumsRight.Text = SumsCaption
         RTBDynamicFunctionsAverageRight.Text = AverageCaption
-        RMInsertFunctionsAsRight.Items.Add(RLStaticFunctionsRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsSumsRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsAverageRight)
-        RMInsertFunctionsAsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsPercentInSeriesRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsPercentInSetRight)
-        RMInsertFunctionsAsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsMaxRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsMinRight)
-        RMInsertFunctionsAsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsOccurencesRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsSTDDevRight)
-        RMInsertFunctionsAsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsDifferenceRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsRankRight)
+        RSBInsertFunctionsRight.Items.Add(RLStaticFunctionsRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsSumsRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsAverageRight)
+        RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsPercentInSeriesRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsPercentInSetRight)
+        RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsMaxRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsMinRight)
+        RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsOccurencesRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsSTDDevRight)
+        RSBInsertFunctionsRight.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsDifferenceRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsRankRight)
         graphsLabelRight = New C1.Win.C1Ribbon.RibbonLabel()
         graphsLabelRight.Text = "Graphs"
-        RMInsertFunctionsAsRight.Items.Add(graphsLabelRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBStaticFunctionsSparklinesRight)
-        RMInsertFunctionsAsRight.Items.Add(RLDynamicFunctionsRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBDynamicFunctionsSumsRight)
-        RMInsertFunctionsAsRight.Items.Add(RTBDynamicFunctionsAverageRight)
+        RSBInsertFunctionsRight.Items.Add(graphsLabelRight)
+        RSBInsertFunctionsRight.Items.Add(RTBStaticFunctionsSparklinesRight)
+        RSBInsertFunctionsRight.Items.Add(RLDynamicFunctionsRight)
+        RSBInsertFunctionsRight.Items.Add(RTBDynamicFunctionsSumsRight)
+        RSBInsertFunctionsRight.Items.Add(RTBDynamicFunctionsAverageRight)
         '
         'left
         RTBStaticFunctionsSumsLeft = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -253,28 +253,28 @@ Partial Public Class PowerWindow
         RTBStaticFunctionsSparklinesLeft.Text = "Sparklines"
         RTBDynamicFunctionsSumsLeft.Text = SumsCaption
         RTBDynamicFunctionsAverageLeft.Text = AverageCaption
-        RMInsertFunctionsAsLeft.Items.Add(RLStaticFunctionsLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsSumsLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsAverageLeft)
-        RMInsertFunctionsAsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsPercentInSeriesLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsPercentInSetLeft)
-        RMInsertFunctionsAsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsMaxLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsMinLeft)
-        RMInsertFunctionsAsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsOccurencesLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsSTDDevLeft)
-        RMInsertFunctionsAsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsDifferenceLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsRankLeft)
+        RSBInsertFunctionsLeft.Items.Add(RLStaticFunctionsLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsSumsLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsAverageLeft)
+        RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsPercentInSeriesLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsPercentInSetLeft)
+        RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsMaxLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsMinLeft)
+        RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsOccurencesLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsSTDDevLeft)
+        RSBInsertFunctionsLeft.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsDifferenceLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsRankLeft)
         graphsLabelLeft = New C1.Win.C1Ribbon.RibbonLabel()
         graphsLabelLeft.Text = "Graphs"
-        RMInsertFunctionsAsLeft.Items.Add(graphsLabelLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBStaticFunctionsSparklinesLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RLDynamicFunctionsLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBDynamicFunctionsSumsLeft)
-        RMInsertFunctionsAsLeft.Items.Add(RTBDynamicFunctionsAverageLeft)
+        RSBInsertFunctionsLeft.Items.Add(graphsLabelLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBStaticFunctionsSparklinesLeft)
+        RSBInsertFunctionsLeft.Items.Add(RLDynamicFunctionsLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBDynamicFunctionsSumsLeft)
+        RSBInsertFunctionsLeft.Items.Add(RTBDynamicFunctionsAverageLeft)
         '
         'show modes of the static functions
         RTBStaticFunctionsSumsTop.Tag = PivotShowMode.SumsTop
@@ -329,7 +329,7 @@ Partial Public Class PowerWindow
         RTBStaticFunctionsSparklinesRight.Tag = PivotShowMode.SparklinesRight
         '
         'click handlers
-        For Each itemTop In RMInsertFunctionsAsTop.Items
+        For Each itemTop In RSBInsertFunctionsTop.Items
             ' This test matches the exact type only, so labels and separators are skipped, and so
             ' is any item whose type derives from RibbonToggleButton. The handler is wired only to
             ' the buttons that are in the menu when this loop runs. A toggle added to a menu after
@@ -343,20 +343,20 @@ Partial Public Class PowerWindow
         Next
         ' Same wiring for the bottom menu. Each menu is walked on its own, because a button
         ' belongs to only one of the four item collections.
-        For Each itemBottom In RMInsertFunctionsAsBottom.Items
+        For Each itemBottom In RSBInsertFunctionsBottom.Items
             If itemBottom.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(itemBottom, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
         Next
         ' Same wiring for the left menu.
-        For Each itemLeft In RMInsertFunctionsAsLeft.Items
+        For Each itemLeft In RSBInsertFunctionsLeft.Items
             If itemLeft.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(itemLeft, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
         Next
         ' Same wiring for the right menu. This is the last step, so when the method returns, all
         ' four menus are complete and wired.
-        For Each itemRight In RMInsertFunctionsAsRight.Items
+        For Each itemRight In RSBInsertFunctionsRight.Items
             If itemRight.GetType() Is GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then
                 AddHandler CType(itemRight, C1.Win.C1Ribbon.RibbonToggleButton).Click, AddressOf OnInsertFunctionsAs
             End If
