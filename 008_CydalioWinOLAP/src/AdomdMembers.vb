@@ -6,12 +6,12 @@ Imports Cydalio.Connectors.Olap
 ''' members already present.
 ''' </summary>
 Public Class AdomdMembers
-    Inherits List(Of Member)
+    Inherits List(Of Microsoft.AnalysisServices.AdomdClient.Member)
     Public Function Clone(Optional ByVal MyExcludeMeasures As Boolean = False) As AdomdMembers
         Dim oRet As AdomdMembers
         If MyExcludeMeasures = True Then
             oRet = New AdomdMembers
-            For Each member As Member In Me
+            For Each member As Microsoft.AnalysisServices.AdomdClient.Member In Me
                 If member.LevelName <> "[Measures].[MeasuresLevel]" Then
                     ' oRet.Add calls this class's Add, so members that share a unique name are
                     ' kept only once, and the copy holds the same Member objects.
@@ -21,13 +21,13 @@ Public Class AdomdMembers
 
         Else
             oRet = New AdomdMembers
-            For Each member As Member In Me
+            For Each member As Microsoft.AnalysisServices.AdomdClient.Member In Me
                 oRet.Add(member)
             Next
         End If
         Return oRet
     End Function
-    Public Function Add(ByVal MyCategory As Member) As Integer
+    Public Function Add(ByVal MyCategory As Microsoft.AnalysisServices.AdomdClient.Member) As Integer
         Dim iIndex As Integer
 
         ' The duplicate test compares unique names exactly, while Item ignores case.
@@ -40,7 +40,7 @@ Public Class AdomdMembers
         End If
         Return iIndex
     End Function
-    Public Function Add(ByVal MyCategory As Member, ByVal MyCheckUniqueName As Boolean) As Integer
+    Public Function Add(ByVal MyCategory As Microsoft.AnalysisServices.AdomdClient.Member, ByVal MyCheckUniqueName As Boolean) As Integer
         Dim iIndex As Integer
         Dim bNotExisting As Boolean
 
@@ -63,14 +63,14 @@ Public Class AdomdMembers
 
 #Region "Get"
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As Member
+    Default Public ReadOnly Property Item(ByVal Mykey As String) As Microsoft.AnalysisServices.AdomdClient.Member
         Get
             Dim bFound As Boolean
-            Dim oMember As Member = Nothing
+            Dim oMember As Microsoft.AnalysisServices.AdomdClient.Member = Nothing
             If Me.Count <= 0 Then
                 Return Nothing
             Else
-                For Each oItem As Member In Me
+                For Each oItem As Microsoft.AnalysisServices.AdomdClient.Member In Me
                     oMember = oItem
                     ' Case is ignored and the first match wins. If nothing matches, Nothing is
                     ' returned.
@@ -92,7 +92,7 @@ Public Class AdomdMembers
         If Me.Count <= 0 Then
             bRet = False
         Else
-            For Each oitem As Member In Me
+            For Each oitem As Microsoft.AnalysisServices.AdomdClient.Member In Me
                 If oitem.UniqueName = Key Then
                     Return True
                 End If
@@ -110,7 +110,7 @@ Public Class AdomdMembers
         If Me.Count <= 0 Then
             Return sRet
         End If
-        For Each oItem As Member In Me
+        For Each oItem As Microsoft.AnalysisServices.AdomdClient.Member In Me
             bNotEmpty = (sRet <> String.Empty)
             If bNotEmpty Then
                 sRet += ",|"
@@ -139,7 +139,7 @@ Public Class AdomdMembers
         If Me.Count <= 0 Then
             Return sRet
         End If
-        For Each oItem As Member In Me
+        For Each oItem As Microsoft.AnalysisServices.AdomdClient.Member In Me
             bSkipMeasure = False
             If MyIncludeMeasureName = False Then
                 ' A measure is recognised only by this fixed level name, as in Clone.
@@ -164,7 +164,7 @@ Public Class AdomdMembers
         Else
             Dim splitStrings As New CVStrings
             Dim oTemp As String
-            For Each member As Member In Me
+            For Each member As Microsoft.AnalysisServices.AdomdClient.Member In Me
                 oTemp = AdomdHelper.GetParentHeirarchyUniqueName(myCube, member)
                 If Not String.IsNullOrEmpty(oTemp) Then
                     splitStrings.Add(oTemp)
@@ -183,7 +183,7 @@ Public Class AdomdMembers
         Else
             Dim splitStrings As New CVStrings
             Dim oTemp As String
-            For Each member As Member In Me
+            For Each member As Microsoft.AnalysisServices.AdomdClient.Member In Me
                 oTemp = AdomdHelper.GetParentLevelUniqueName(myCube, member)
                 If Not String.IsNullOrEmpty(oTemp) Then
                     splitStrings.Add(oTemp)

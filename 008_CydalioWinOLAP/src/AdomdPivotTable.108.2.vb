@@ -27,7 +27,7 @@ Partial Public Class AdomdPivotTable
     ''' <param name="MyMember"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnShowPopupMenuForMeasure(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Member, ByVal e As MouseEventArgs)
+    Private Sub OnShowPopupMenuForMeasure(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As MouseEventArgs)
 
         Dim AddMeasureMenu As Windows.Forms.ToolStripMenuItem
         Dim cubedefHierarchies As Hierarchies

@@ -67,36 +67,6 @@ Partial Public Class AdomdPivotTable
 
     End Function
 
-    Public Overrides Sub ReplaceParserFilter(ByRef MySource As OlapParser.ParserFilterMember, ByVal MyParserObjects As OlapParser.ParserObjects)
-        Dim mvarParserObject As OlapParser.ParserObject
-        Dim mvarReportFilter As OlapParser.ParserFilterMember
-        If MySource Is Nothing Then Exit Sub
-        If MySource.ParserHierarchy Is Nothing Then Exit Sub
-        If MySource.ParserHierarchy.Hierarchy Is Nothing Then Exit Sub
-        If MyParserObjects Is Nothing Then Exit Sub
-        If MyParserObjects.Count <= 0 Then Exit Sub
-        If Me.ReportView Is Nothing Then Exit Sub
-        If Me.ReportView.DefinedReportFilters Is Nothing Then Exit Sub
-        If Me.ReportView.DefinedReportFilters.FilterMembers Is Nothing Then Exit Sub
-        If Not Me.ReportView.DefinedReportFilters.FilterMembers.Count > 0 Then Exit Sub
-
-        For Each mvarReportFilter In Me.ReportView.DefinedReportFilters.FilterMembers
-            ' Each filter matching by UniqueName has its hierarchy removed, then all of
-            ' MyParserObjects are added without the used-hierarchy check that AddReportFilters
-            ' applies.
-            If mvarReportFilter.UniqueName = MySource.UniqueName Then
-                Me.ReportView.DefinedReportFilters.RemoveHierarchy(mvarReportFilter.ParserHierarchy.Hierarchy)
-                For Each mvarParserObject In MyParserObjects
-                    Me.ReportView.DefinedReportFilters.ParserObjects.Add(mvarParserObject)
-                Next
-                Me.ReportView.DefinedReportFilters.Refresh(True)
-                Dim mvarSQLDescription As String = CStr(mvarParserBuilder.SQLDescription)
-                If Not String.IsNullOrEmpty(mvarSQLDescription) Then
-                    Me.ExecuteQuery(mvarSQLDescription, False)
-                End If
-            End If
-        Next
-    End Sub
 
 
 End Class

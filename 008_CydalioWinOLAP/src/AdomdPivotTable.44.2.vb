@@ -10,7 +10,7 @@ Partial Public Class AdomdPivotTable
     ''' Looks for the member's parent hierarchy on axis 0 first, then on axis 1. It returns 0 or 1
     ''' for the first axis whose hierarchies include that unique name, otherwise None.
     ''' </summary>
-    Private Function GetTableAxisIndex(ByRef MyAdomdMember As Member) As PivotAxisIndex
+    Private Function GetTableAxisIndex(ByRef MyAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member) As PivotAxisIndex
         Dim myAxisIndex As PivotAxisIndex = PivotAxisIndex.None
         Dim myCube As Cube
 
@@ -111,7 +111,7 @@ Partial Public Class AdomdPivotTable
         Dim myAdomdMembers As AdomdMembers
         Dim rowCount As Integer
         Dim columnCount As Integer
-        Dim myAdomdMember As Member
+        Dim myAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim r As Integer
         Dim c As Integer
         Dim rowPivotMember As PivotMember
@@ -128,15 +128,15 @@ Partial Public Class AdomdPivotTable
                     ' GetType Is compares exact types, so subclasses of Member or PivotMember are
                     ' not picked up.
                     If Not Me (r, MyColumn) Is Nothing AndAlso
-                            Me (r, MyColumn).GetType Is GetType(Member) Then
-                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                            Me (r, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
                         myAdomdMembers.Add (myAdomdMember)
                     ElseIf Not Me (r, MyColumn) Is Nothing AndAlso
                             Me (r, MyColumn).GetType Is GetType(PivotMember) Then
                         rowPivotMember = CType(Me (r, MyColumn), PivotMember)
                         If Not rowPivotMember.Member Is Nothing AndAlso
-                                rowPivotMember.Member.GetType Is GetType(Member) Then
-                            myAdomdMember = CType(rowPivotMember.Member, Member)
+                                rowPivotMember.Member.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            myAdomdMember = CType(rowPivotMember.Member, Microsoft.AnalysisServices.AdomdClient.Member)
                             If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
                                 myAdomdMembers.Add (myAdomdMember)
                             End If
@@ -148,15 +148,15 @@ Partial Public Class AdomdPivotTable
             If columnCount > 0 Then
                 For c = 0 To columnCount - 1
                     If Not Me (MyRow, c) Is Nothing AndAlso
-                            Me (MyRow, c).GetType Is GetType(Member) Then
-                        myAdomdMember = CType(Me (MyRow, c), Member)
+                            Me (MyRow, c).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        myAdomdMember = CType(Me (MyRow, c), Microsoft.AnalysisServices.AdomdClient.Member)
                         myAdomdMembers.Add (myAdomdMember)
                     ElseIf Not Me (MyRow, c) Is Nothing AndAlso
                             Me (MyRow, c).GetType Is GetType(PivotMember) Then
                         columnPivotMember = CType(Me (MyRow, c), PivotMember)
                         If Not columnPivotMember.Member Is Nothing AndAlso
-                                columnPivotMember.Member.GetType Is GetType(Member) Then
-                            myAdomdMember = CType(columnPivotMember.Member, Member)
+                                columnPivotMember.Member.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            myAdomdMember = CType(columnPivotMember.Member, Microsoft.AnalysisServices.AdomdClient.Member)
                             If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
                                 myAdomdMembers.Add (myAdomdMember)
                             End If
@@ -171,8 +171,8 @@ Partial Public Class AdomdPivotTable
             If rowCount > 0 Then
                 For r = 0 To rowCount - 1
                     If Not Me (r, MyColumn) Is Nothing AndAlso
-                            Me (r, MyColumn).GetType Is GetType(Member) Then
-                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                            Me (r, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
                         ' This must match the level name the server reports for measures exactly.
                         ' Any other spelling lets measures through.
                         If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then
@@ -182,8 +182,8 @@ Partial Public Class AdomdPivotTable
                             Me (r, MyColumn).GetType Is GetType(PivotMember) Then
                         rowPivotMember = CType(Me (r, MyColumn), PivotMember)
                         If Not rowPivotMember.Member Is Nothing AndAlso
-                                rowPivotMember.Member.GetType Is GetType(Member) Then
-                            myAdomdMember = CType(rowPivotMember.Member, Member)
+                                rowPivotMember.Member.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            myAdomdMember = CType(rowPivotMember.Member, Microsoft.AnalysisServices.AdomdClient.Member)
                             If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
                                 myAdomdMembers.Add (myAdomdMember)
                             End If
@@ -195,8 +195,8 @@ Partial Public Class AdomdPivotTable
             If columnCount > 0 Then
                 For c = 0 To columnCount - 1
                     If Not Me (MyRow, c) Is Nothing AndAlso
-                            Me (MyRow, c).GetType Is GetType(Member) Then
-                        myAdomdMember = CType(Me (MyRow, c), Member)
+                            Me (MyRow, c).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        myAdomdMember = CType(Me (MyRow, c), Microsoft.AnalysisServices.AdomdClient.Member)
                         If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then
                             myAdomdMembers.Add (myAdomdMember)
                         End If
@@ -204,8 +204,8 @@ Partial Public Class AdomdPivotTable
                             Me (MyRow, c).GetType Is GetType(PivotMember) Then
                         columnPivotMember = CType(Me (MyRow, c), PivotMember)
                         If Not columnPivotMember.Member Is Nothing AndAlso
-                                columnPivotMember.Member.GetType Is GetType(Member) Then
-                            myAdomdMember = CType(columnPivotMember.Member, Member)
+                                columnPivotMember.Member.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            myAdomdMember = CType(columnPivotMember.Member, Microsoft.AnalysisServices.AdomdClient.Member)
                             If myAdomdMember.UniqueName = myAdomdMember.UniqueName Then
                                 myAdomdMembers.Add (myAdomdMember)
                             End If
@@ -225,7 +225,7 @@ Partial Public Class AdomdPivotTable
     Private Function GetDrillDownElements_Column(ByVal MyColumn As Integer, Optional ByVal MyIncludeMeasure As Boolean = False) As AdomdMembers
         Dim myAdomdMembers As AdomdMembers
         Dim rowCount As Integer
-        Dim myAdomdMember As Member
+        Dim myAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim r As Integer
 
         myAdomdMembers = New AdomdMembers
@@ -236,8 +236,8 @@ Partial Public Class AdomdPivotTable
             If rowCount > 0 Then
                 For r = 0 To rowCount - 1
                     If Not Me (r, MyColumn) Is Nothing Then
-                        If Me (r, MyColumn).GetType Is GetType(Member) Then
-                            myAdomdMember = CType(Me (r, MyColumn), Member)
+                        If Me (r, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            myAdomdMember = CType(Me (r, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
                             myAdomdMembers.Add (myAdomdMember)
                         End If
                     End If
@@ -247,8 +247,8 @@ Partial Public Class AdomdPivotTable
             If rowCount > 0 Then
                 For r = 0 To rowCount - 1
                     If Not Me (r, MyColumn) Is Nothing AndAlso
-                            Me (r, MyColumn).GetType Is GetType(Member) Then
-                        myAdomdMember = CType(Me (r, MyColumn), Member)
+                            Me (r, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        myAdomdMember = CType(Me (r, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
                         ' This is the same measures filter as in GetDrillDownElements. With
                         ' MyIncludeMeasure set to True, the filter is skipped.
                         If myAdomdMember.LevelName <> "[Measures].[MeasuresLevel]" Then

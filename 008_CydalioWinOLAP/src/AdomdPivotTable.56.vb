@@ -10,7 +10,7 @@ Partial Public Class AdomdPivotTable
     ''' Returns an empty string when tooltips are turned off. Otherwise it returns markup with a
     ''' header, a level row, and optional measure and property sections.
     ''' </summary>
-    Protected Overloads Function GetToolStripString(ByRef MyMember As Member) As String
+    Protected Overloads Function GetToolStripString(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member) As String
 
         Dim RetString As String
         Dim Title As String

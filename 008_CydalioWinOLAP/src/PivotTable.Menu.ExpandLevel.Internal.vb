@@ -11,7 +11,7 @@ Partial Public Class AdomdPivotTable
   ''' member's depth. It adds nothing when the member has no children or that level has no Child.
   ''' Any exception keeps the entries added so far, and Enabled is never changed.
   ''' </summary>
-  Private Sub PrepareInternalExpandSetLevelsExtMenu(ByRef MyMember As Member, ByRef MyMenu As ToolStripMenuItem)
+  Private Sub PrepareInternalExpandSetLevelsExtMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
 
 
     Try
@@ -74,7 +74,7 @@ Partial Public Class AdomdPivotTable
   ''' Same walk as the Ext variant but with the non-Ext handlers. Enabled is set afterwards
   ''' whether or not it fails.
   ''' </summary>
-  Private Sub PrepareInternalExpandNextLevelsMenu(ByRef MyMember As Member, ByRef MyMenu As ToolStripMenuItem)
+  Private Sub PrepareInternalExpandNextLevelsMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
 
     Dim MyLevel As Cydalio.Connectors.Olap.Level
     Dim MyServerType As Cydalio.Connectors.Olap.OlapServerType
@@ -153,7 +153,7 @@ Partial Public Class AdomdPivotTable
   ''' <summary>
   ''' Mirrors PrepareInternalExpandNextLevelsMenu using the Ext handlers.
   ''' </summary>
-  Private Sub PrepareInternalExpandNextLevelsExtMenu(ByRef MyMember As Member, ByRef MyMenu As ToolStripMenuItem)
+  Private Sub PrepareInternalExpandNextLevelsExtMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
 
     Dim MyLevel As Cydalio.Connectors.Olap.Level
     Dim MyServerType As Cydalio.Connectors.Olap.OlapServerType
@@ -225,7 +225,7 @@ Partial Public Class AdomdPivotTable
   ''' The layout is member, separator, levels, separator, then the Top N and Bottom N entries. The
   ''' early exits return before anything is added and leave Enabled unchanged.
   ''' </summary>
-  Private Sub PrepareInternalExpandLevelsExtMenu(ByRef MyMember As Member, ByRef MyMenu As ToolStripMenuItem)
+  Private Sub PrepareInternalExpandLevelsExtMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
 
     Dim MyItem As ToolStripMenuItem
 
@@ -290,7 +290,7 @@ Partial Public Class AdomdPivotTable
   ''' <summary>
   ''' Same layout as PrepareInternalExpandSetLevelsExtMenu with the non-Ext handlers.
   ''' </summary>
-  Private Sub PrepareInternalExpandSetLevelsMenu(ByRef MyMember As Member, ByRef MyMenu As ToolStripMenuItem)
+  Private Sub PrepareInternalExpandSetLevelsMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
 
     Try
       Dim MyLevel As Cydalio.Connectors.Olap.Level = Nothing
