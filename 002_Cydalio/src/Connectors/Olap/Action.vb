@@ -21,6 +21,9 @@ Public Class Action
     Private mvarActionCoordinateTypeEnum As ActionCoordinateTypeEnum
     Private mvarCube As Cube
     Private mvarContent As String
+    Public Sub New(Optional ByRef MyCube As Cube = Nothing)
+        mvarCube = MyCube
+    End Sub
 #End Region
 
 #Region "Properties"

@@ -33,6 +33,11 @@ Namespace Connectors.Olap
 
         Protected mvarCachedMembers As Members
 
+        Protected Sub New(ByRef MyDatabase As Database, Optional ByVal MyName As String = Nothing)
+            mvarDatabase = MyDatabase
+            Name = MyName
+        End Sub
+
 #End Region
 
 #Region " Abstract "

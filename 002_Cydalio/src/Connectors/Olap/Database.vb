@@ -15,6 +15,10 @@ Namespace Connectors.Olap
 		Protected mvarLastError As ErrorInfo.ApplicationError
 
 		Protected mvarIsDisposed As Boolean
+		Protected Sub New(ByRef MyServer As Server, Optional ByVal MyName As String = Nothing)
+			mvarServer = MyServer
+			Name = MyName
+		End Sub
 #End Region
 
 		Public MustOverride Sub Connect(ByRef MyErrorInfo As ErrorInfo.ApplicationError) Implements IDatabase.Connect

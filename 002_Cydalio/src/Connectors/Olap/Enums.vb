@@ -10,6 +10,8 @@ Namespace Connectors.Olap
     ''' </summary>
     ''' <remarks></remarks>
     Public Enum OlapServerType
+        None = -2
+        msSqlServer = -1
         ''' <summary>
         ''' 2000 VERSION
         ''' </summary>

@@ -18,6 +18,11 @@ Partial Public Class Hierarchy
     Public Sub New(ByRef MyDimension As Dimension)
         mvarDimension = MyDimension
     End Sub
+    Public Sub New(ByRef MyDimension As Dimension, ByVal MyName As String, ByVal MyUniqueName As String)
+        Me.New(MyDimension)
+        Name = MyName
+        UniqueName = MyUniqueName
+    End Sub
     Public Overrides ReadOnly Property ObjectType As ObjectTypeEnum
         Get
             Return ObjectTypeEnum.Hierarchy

@@ -22,6 +22,9 @@ Public Class KPI
     ''' </summary>
     Private mvarKPIMembers As KPIMembers
     Private mvarParentKPI As KPI
+    Public Sub New(Optional ByRef MyCube As Cube = Nothing)
+        mvarCube = MyCube
+    End Sub
 
     ''' <summary>
     ''' Depth is the number of backslash-separated segments in DisplayFolder, and an empty folder

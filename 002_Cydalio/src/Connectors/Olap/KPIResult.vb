@@ -22,6 +22,10 @@ Namespace Connectors.Olap
         Private mvarTrend As Integer
         Private mvarWeight As Double
         Private mvarPivotFilters As Cydalio.Olap.Data.PivotFilters
+        Public Sub New(ByRef MyKPI As KPI, ByVal MyValue As Object, ByVal MyGoal As Object, ByVal MyFormattedValue As String, ByVal MyFormattedGoal As String, ByVal MyStatus As Integer, ByVal MyTrend As Integer, ByVal MyWeight As Double)
+            mvarKPI = MyKPI : mvarValue = MyValue : mvarGoal = MyGoal : mvarFormattedValue = MyFormattedValue
+            mvarFormattedGoal = MyFormattedGoal : mvarStatus = MyStatus : mvarTrend = MyTrend : mvarWeight = MyWeight
+        End Sub
         Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.KPIResult

@@ -17,6 +17,10 @@ Namespace Connectors.Olap
 		Private mvarLevel As Level
 		Private mvarParent As Member
 
+		Public Sub New(Optional ByRef MyLevel As Level = Nothing)
+			mvarLevel = MyLevel
+		End Sub
+
 #Region "Properties"
 
 		Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum

@@ -10,6 +10,10 @@ Public Class MemberProperty
     Private mvarMember As Cydalio.Connectors.Olap.Member
     Private mvarValue As Object
 
+    Public Sub New(Optional ByRef MyMember As Member = Nothing)
+        mvarMember = MyMember
+    End Sub
+
 #End Region
 
 #Region " Properties "
