@@ -16,15 +16,15 @@ Partial Class DialogCubeConnection
             End If
 
             ' Click handlers receive Nothing as sender here.
-            ButtonOK_Click(Nothing, EventArgs.Empty)
+            OnButtonOkClick(Nothing, EventArgs.Empty)
 
         ElseIf k = Keys.Escape Then
 
-            ButtonCancel_Click(Nothing, EventArgs.Empty)
+            OnButtonCancelClick(Nothing, EventArgs.Empty)
 
         ElseIf k = Keys.F1 Then
 
-            ButtonHelp_Click(Nothing, EventArgs.Empty)
+            OnButtonHelpClick(Nothing, EventArgs.Empty)
 
         End If
 

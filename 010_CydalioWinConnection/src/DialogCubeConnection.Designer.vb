@@ -10,7 +10,7 @@ Partial Class DialogCubeConnection
         Me.ButtonOK = New C1.Win.C1Ribbon.RibbonButton()
         Me.RibbonSeparator1 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.ButtonCancel = New C1.Win.C1Ribbon.RibbonButton()
-        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
+        Me.ImageList16 = New System.Windows.Forms.ImageList(Me.components)
         Me.MainInputPanel = New C1.Win.C1InputPanel.C1InputPanel()
         Me.GHDatasourceType = New C1.Win.C1InputPanel.InputGroupHeader()
         Me.RBServer = New C1.Win.C1InputPanel.InputRadioButton()
@@ -68,11 +68,11 @@ Partial Class DialogCubeConnection
         Me.ButtonCancel.Name = "ButtonCancel"
         Me.ButtonCancel.Text = "Cancel"
         '
-        'ImageList1
+        'ImageList16
         '
-        Me.ImageList1.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
-        Me.ImageList1.ImageSize = New System.Drawing.Size(16, 16)
-        Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
+        Me.ImageList16.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
+        Me.ImageList16.ImageSize = New System.Drawing.Size(16, 16)
+        Me.ImageList16.TransparentColor = System.Drawing.Color.Transparent
         '
         'MainInputPanel
         '

@@ -444,6 +444,13 @@ Public Class DialogSelectDataSource
 
     End Function
 
+    ' Shows the tooltip of the data source under the pointer.
+    Private Sub lvSelectDataSource_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim MyItem As ListViewItem = NodeHitTest(e.X, e.Y, Me.lvSelectDataSource)
+        If MyItem Is Nothing OrElse Not Me.ShowToolTips OrElse Me.C1SuperTooltip Is Nothing Then Exit Sub
+        Me.C1SuperTooltip.SetToolTip(Me.lvSelectDataSource, CType(MyItem.Tag, Cydalio.Solutions.DataSource).LongTooltip)
+    End Sub
+
     Private Sub lvSelectDataSource_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles lvSelectDataSource.Resize
         Try
             ' Keeps the single column at 95% of the list width, for example 522 * 0.95 = 495.9,

@@ -93,11 +93,11 @@ Partial Public Class FormSQLConnection
                 If Not ButtonOK.Enabled Then Return
 
                 ' Handlers are called with a Nothing sender, so they must not depend on it.
-                ButtonOK_Click(Nothing, EventArgs.Empty)
+                OnButtonOkClick(Nothing, EventArgs.Empty)
             Case Keys.Escape
-                ButtonCancel_Click(Nothing, EventArgs.Empty)
+                OnButtonCancelClick(Nothing, EventArgs.Empty)
             Case Keys.F1
-                ButtonHelp_Click(Nothing, EventArgs.Empty)
+                OnButtonHelpClick(Nothing, EventArgs.Empty)
         End Select
     End Sub
 
