@@ -139,7 +139,7 @@ Partial Public Class PowerPanels
     ' One handler serves every menu, and the button's parent decides the action. A parent matching
     ' neither case does nothing, and the first matching case wins.
     Select Case True
-      Case myButton.Parent Is Me.btnDDNewDashboardParent OrElse myButton.Parent Is Me.rsBtnNewDashboardParent
+      Case myButton.Parent Is Me.RSBNewDashboard OrElse myButton.Parent Is Me.RSBNewDashboard1
         ' A new dashboard document with the chosen layout
         SelectedLayout = DirectCast(myButton.CommandParameter, ReportSheetTypes)
         myDockDocument = New DockMultiReport(Me, SelectedLayout)
@@ -150,7 +150,7 @@ Partial Public Class PowerPanels
         Me.DockingTabFill.SelectedTab = myDockDocument
         IsDocumentChanged = False
 
-      Case myButton.Parent Is Me.rsBtnNewSheetParent
+      Case myButton.Parent Is Me.RBNewSheetDashBoard
         ' A new sheet with the chosen layout in the current document
         SelectedLayout = DirectCast(myButton.CommandParameter, ReportSheetTypes)
         ' Only the first sheet of the layout is added to the current document. An empty layout, or
