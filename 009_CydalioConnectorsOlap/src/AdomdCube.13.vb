@@ -95,12 +95,12 @@ Partial Public Class AdomdCube
                 CurrentMember.Name = ParentMember.Name
                 CurrentMember.UniqueName = ParentMember.UniqueName
                 CurrentMember.Caption = ParentMember.Caption
-                CurrentMember.Attributes.Add("ChildCount", GetType(Long), ParentMember.ChildCount)
+                CurrentMember.MemberProperties.Add("ChildCount", GetType(Long), ParentMember.ChildCount)
 
                 ' The comparison is ordinal and case-sensitive. Non-default members get no
                 ' IsDefault attribute at all, not a False value.
                 If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultMember) Then
-                    CurrentMember.Attributes.Add("IsDefault", GetType(Boolean), True)
+                    CurrentMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 
                 If Not MyParentMember.Level.Next Is Nothing AndAlso Not MyParentMember.Level.Next.LevelProperties Is Nothing AndAlso MyParentMember.Level.Next.LevelProperties.Count > 0 Then
@@ -207,10 +207,10 @@ Partial Public Class AdomdCube
                 CurrentMember.UniqueName = ParentMember.UniqueName
                 CurrentMember.Caption = ParentMember.Caption
 
-                CurrentMember.Attributes.Add("ChildCount", GetType(Long), ParentMember.ChildCount)
+                CurrentMember.MemberProperties.Add("ChildCount", GetType(Long), ParentMember.ChildCount)
 
                 If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultMember) Then
-                    CurrentMember.Attributes.Add("IsDefault", GetType(Boolean), True)
+                    CurrentMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 
                 'Get the MemberProperties from OLE DB.

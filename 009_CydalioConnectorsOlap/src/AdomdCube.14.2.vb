@@ -69,7 +69,7 @@ End Property
 
                                     MyInnerMember = New Member(MyInnerCateryLevel)
 
-                                    MyInnerMember.Tag = MyAdomdMember
+                                    MyInnerMember.ServerMember = MyAdomdMember
                                     MyInnerMember.Name = MyAdomdMember.Name
                                     MyInnerMember.UniqueName = MyAdomdMember.UniqueName
                                     MyInnerMember.Caption = MyAdomdMember.Caption
@@ -167,7 +167,7 @@ End Property
                                     MyLevelCategory = CType(Me.Levels(MyAdomdMember.LevelName), Level)
 
                                     aCategory = New Member(MyLevelCategory)
-                                    aCategory.Tag = MyAdomdMember
+                                    aCategory.ServerMember = MyAdomdMember
                                     aCategory.Name = MyAdomdMember.Name
                                     aCategory.UniqueName = MyAdomdMember.UniqueName
                                     aCategory.Caption = MyAdomdMember.Caption

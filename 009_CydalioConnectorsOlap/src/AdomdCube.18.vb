@@ -50,7 +50,7 @@ Partial Public Class AdomdCube
       ' Create a member object
       Member = New Member(Level)
 
-      Member.Tag = Result
+      Member.ServerMember = Result
       Member.UniqueName = Result.UniqueName
       Member.Name = Result.Name
       Member.Caption = Result.Caption

@@ -15,7 +15,7 @@ Partial Public Class AdomdCube : Inherits Cube
         Dim pDimension As Dimension
         Dim Prop As Microsoft.AnalysisServices.AdomdClient.Property
         Dim Cube As Cube
-        CubeDef = CType(Me.CubeDef, Microsoft.AnalysisServices.AdomdClient.CubeDef)
+        CubeDef = CType(Me.ServerCube, Microsoft.AnalysisServices.AdomdClient.CubeDef)
 
         If Not (CubeDef Is Nothing) Then
             If Not CubeDef.Dimensions Is Nothing Then
@@ -52,7 +52,7 @@ Partial Public Class AdomdCube : Inherits Cube
                                             Case DimensionPropertyEnum.DIMENSION_CAPTION.ToString
                                                 ' The caption is also kept as an extended property
                                                 ' under its own property name.
-                                                pDimension.ExtendedProperties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, Prop.GetType(), Prop.Value)
+                                                pDimension.OlapProperties.SetProperty(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, Prop.GetType(), Prop.Value)
                                             Case DimensionPropertyEnum.DIMENSION_TYPE.ToString
                                                 ' A value of Nothing leaves the model's default in
                                                 ' place.
@@ -60,7 +60,7 @@ Partial Public Class AdomdCube : Inherits Cube
                                                     ' The same numeric type code is stored in both Type
                                                     ' and DimensionType.
                                                     pDimension.Type = CType(CInt(.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value), DimensionTypeEnum)
-                                                    pDimension.DimensionType = CType(CInt(.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value), DimensionTypeEnum)
+                                                    pDimension.Type = CType(CInt(.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value), DimensionTypeEnum)
                                                 End If
                                             Case DimensionPropertyEnum.DIMENSION_CARDINALITY.ToString
                                                 If Not .Properties(DimensionPropertyEnum.DIMENSION_CARDINALITY.ToString).Value Is Nothing Then
@@ -70,7 +70,7 @@ Partial Public Class AdomdCube : Inherits Cube
                                                 If Not .Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value Is Nothing Then
                                                     ' The server ordinal fills both OrdinalPosition and
                                                     ' Ordinal.
-                                                    pDimension.OrdinalPosition = CInt(.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
+                                                    pDimension.Ordinal = CInt(.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
                                                     pDimension.Ordinal = CInt(.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
                                                 End If
                                             Case DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString

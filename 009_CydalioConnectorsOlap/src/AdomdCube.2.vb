@@ -118,17 +118,17 @@ Partial Public Class AdomdCube
 
             ' If no connection can be made, or there is no CubeDef, the empty collection is
             ' returned.
-            If Not IsValidConnection(Me.Database) Then
+            If Not Me.Database.IsConnected Then
                 Me.Database.Connect(_Error)
             End If
 
             ' Try again after connecting.
-            If Not IsValidConnection(Me.Database) Then
+            If Not Me.Database.IsConnected Then
                 Return mvarServerNamedSetGroups
             End If
 
-            If IsValidConnection(Me.Database) Then
-                If Me.CubeDef Is Nothing Then
+            If Me.Database.IsConnected Then
+                If Me.ServerCube Is Nothing Then
                     Return mvarServerNamedSetGroups
                 End If
             End If
@@ -138,7 +138,7 @@ Partial Public Class AdomdCube
                 ' are read.
                 Me.Database.ReConnect(_Error, True)
 
-                Dim _CubeDef As Microsoft.AnalysisServices.AdomdClient.CubeDef = Me.CubeDef
+                Dim _CubeDef As Microsoft.AnalysisServices.AdomdClient.CubeDef = Me.ServerCube
                 If Not _CubeDef Is Nothing Then
                     If Not _CubeDef.NamedSets Is Nothing Then
                         If _CubeDef.NamedSets.Count > 0 Then
@@ -194,7 +194,7 @@ Partial Public Class AdomdCube
                                             Case NamedSetPropertyEnum.DisplayFolder.ToString
                                                 ' The display folder is kept only when the server
                                                 ' type is known.
-                                                If Not IsNothing(_Property.Value) AndAlso Me.Server.ServerType <> OlapServerType.Unknown Then
+                                                If Not IsNothing(_Property.Value) AndAlso Me.Server.ServerType <> OlapServerType.None Then
                                                     mvarNamedSet.DisplayFolder = CStr(_Property.Value)
                                                 End If
 

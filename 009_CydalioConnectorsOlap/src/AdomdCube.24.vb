@@ -55,7 +55,7 @@ Partial Public Class AdomdCube
                         ' dimensions leaves the current dimensions and measures as they are.
                         If ServerCube.Dimensions.Count <= 0 Then Exit Sub
 
-                        Me.Properties.Add("ServerCube", ServerCube.GetType, ServerCube)
+                        Me.OlapProperties.SetProperty("ServerCube", ServerCube.GetType, ServerCube)
 
                         ' Measures are cleared along with dimensions, but this method never adds
                         ' measures back.
@@ -103,13 +103,13 @@ Partial Public Class AdomdCube
                                     ' keeps the dimension's existing default.
                                     Select Case PropertyName
                                         Case DimensionPropertyEnum.DIMENSION_CAPTION.ToString
-                                            NewDimension.Properties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, prop.GetType, prop.Value)
+                                            NewDimension.OlapProperties.SetProperty(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, prop.GetType, prop.Value)
 
                                         Case DimensionPropertyEnum.DIMENSION_TYPE.ToString
                                             If Not MyDimension.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value Is Nothing Then
                                                 ' The same server value fills both DimensionType and
                                                 ' Type.
-                                                NewDimension.DimensionType = CType(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
+                                                NewDimension.Type = CType(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
                                                 NewDimension.Type = CType(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
                                             End If
 
@@ -123,7 +123,7 @@ Partial Public Class AdomdCube
                                                 ' The server ordinal sets both Ordinal and Index.
                                                 ' For example, an ordinal of 3 gives Index 3.
                                                 NewDimension.Ordinal = CInt(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
-                                                NewDimension.Index = CInt(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
+                                                NewDimension.Ordinal = CInt(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
                                             End If
 
                                         Case DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString
@@ -143,7 +143,7 @@ Partial Public Class AdomdCube
 
                                         Case DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString
                                             If Not MyDimension.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value Is Nothing Then
-                                                NewDimension.Visible = CBool(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value)
+                                                NewDimension.IsVisible = CBool(MyDimension.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value)
                                             End If
                                     End Select
 

@@ -61,7 +61,7 @@ Partial Public Class AdomdCube
             If mvarDimensions.Count = 0 Then
                 mydimensions = MyBase.Dimensions
             Else
-                mydefinition = Me.m_obj_ADOMD_CubeDef
+                mydefinition = Me.ServerCube
                 ' A missing definition, a missing dimension collection or zero dimensions all end
                 ' the refresh without changing anything.
                 If mydefinition Is Nothing Then
@@ -135,12 +135,12 @@ Partial Public Class AdomdCube
                 ' and a Nothing value keeps the field's previous value.
                 Select Case myProperty.Name
                     Case DimensionPropertyEnum.DIMENSION_CAPTION.ToString
-                        MyDimension.CustomProperties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, myProperty.GetType(), myProperty.Value)
+                        MyDimension.OlapProperties.SetProperty(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, myProperty.GetType(), myProperty.Value)
                     Case DimensionPropertyEnum.DIMENSION_TYPE.ToString
                         If myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value IsNot Nothing Then
                             ' The server type feeds both Type and DimensionType.
                             MyDimension.Type = CType(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
-                            MyDimension.DimensionType = CType(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
+                            MyDimension.Type = CType(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value, DimensionTypeEnum)
                         End If
                     Case DimensionPropertyEnum.DIMENSION_CARDINALITY.ToString
                         If myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_CARDINALITY.ToString).Value IsNot Nothing Then
@@ -151,7 +151,7 @@ Partial Public Class AdomdCube
                             ' SortOrder follows the server ordinal. For example, ordinal 3 gives
                             ' SortOrder 3.
                             MyDimension.Ordinal = CInt(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
-                            MyDimension.SortOrder = CInt(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
+                            MyDimension.Ordinal = CInt(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_ORDINAL.ToString).Value)
                         End If
                     Case DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString
                         If myAdomdObject.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value IsNot Nothing Then
@@ -167,7 +167,7 @@ Partial Public Class AdomdCube
                         End If
                     Case DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString
                         If myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value IsNot Nothing Then
-                            MyDimension.Visible = CBool(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value)
+                            MyDimension.IsVisible = CBool(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_IS_VISIBLE.ToString).Value)
                         End If
                 End Select
             Loop

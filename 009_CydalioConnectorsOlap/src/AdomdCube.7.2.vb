@@ -126,7 +126,7 @@ Partial Public Class AdomdCube
 
         If Not vLevel Is Nothing Then
             vMember = New Member(vLevel)
-            vMember.Tag = MyAdomdMember
+            vMember.ServerMember = MyAdomdMember
             vMember.Name = MyAdomdMember.Name
             vMember.UniqueName = MyAdomdMember.UniqueName
             vMember.Caption = MyAdomdMember.Caption
@@ -164,7 +164,7 @@ Partial Public Class AdomdCube
         Dim vAdomdKPI As Microsoft.AnalysisServices.AdomdClient.Kpi
         Dim vKPI As KPI
 
-        vCube = Me.CubeDef
+        vCube = Me.ServerCube
 
         ' With no cube definition or no KPIs, the collection is left as it is.
         If vCube Is Nothing Then Exit Sub

@@ -48,19 +48,19 @@ Partial Public Class AdomdCube
 
             Dim MyException As ApplicationError = Nothing
 
-            If Not MyDatabase.IsConnected Then
-                MyDatabase.Connect(MyException)
+            If Not Database.IsConnected Then
+                Database.Connect(MyException)
             End If
 
             ' If the connection cannot be made, the empty collection is returned and nothing
             ' is cached.
-            If Not MyDatabase.IsConnected Then
+            If Not Database.IsConnected Then
                 Return mvarDimensions
             End If
 
-            If MyDatabase.IsConnected Then
+            If Database.IsConnected Then
                 ' Without a cube definition there is nothing to extract.
-                If AdomdCubeDef Is Nothing Then
+                If ServerCube Is Nothing Then
                     Return mvarDimensions
                 End If
             End If
@@ -68,10 +68,10 @@ Partial Public Class AdomdCube
             ' This status and LoadedCubeMeasureGroupDimensions bracket the load. The closing
             ' status is raised even when extraction threw, because those exceptions are
             ' swallowed.
-            MyServer.OnConnectionStatus(ConnectionEnum.LoadCubeMeasureGroupDimensions, Me)
+            Server.OnConnectionStatus(ConnectionEnum.Dimensions_Populating, Me)
 
             Try
-                MyDatabase.ReConnect(MyException, True)
+                Database.ReConnect(MyException, True)
 
                 'First load cube dimensions 
                 ExtractDimensions(True)
@@ -79,7 +79,7 @@ Partial Public Class AdomdCube
                 'Load measure groups 
                 ExtractMeasureGroups()
 
-                MyDatabase.DisConnect()
+                Database.DisConnect()
             Catch ex As Exception
             End Try
 
@@ -89,7 +89,7 @@ Partial Public Class AdomdCube
                 ' reports a major version above zero.
                 Dim MyLevel As Level = SystemDimensionMeasures()
                 If Not MyLevel Is Nothing Then
-                    If MyServer.MajorVersion > 0 Then
+                    If Server.MajorVersion > 0 Then
                         Dim MyMeasureGroups As MeasureGroups = MyLevel.UserMeasureGroups
                         If Not MyMeasureGroups Is Nothing AndAlso MyMeasureGroups.Count > 0 Then
                             For Each MyMeasureGroup In MyMeasureGroups
@@ -110,7 +110,7 @@ Partial Public Class AdomdCube
             Catch ex As Exception
             End Try
 
-            MyServer.OnConnectionStatus(ConnectionEnum.LoadedCubeMeasureGroupDimensions, Me)
+            Server.OnConnectionStatus(ConnectionEnum.Dimensions_Populated, Me)
 
             Return mvarDimensions
         End Get
@@ -169,15 +169,15 @@ Partial Public Class AdomdCube
             End Try
 
             Try
-                MyDatabase.ReConnect(MyException, True)
+                Database.ReConnect(MyException, True)
 
                 ' When LoadAllMembers is off, only the siblings under the parent of the
                 ' level's first member are loaded. This keeps large levels from being fetched
                 ' in full.
-                If Not MyDatabase.LoadAllMembers Then
+                If Not Database.LoadAllMembers Then
                     'Get members below the parent of the default member
                     MyDefaultMember = Nothing
-                    MyDefaultMember = GetAdomdMember(MyLevel.UniqueName & ".MEMBERS.Item(0)")
+                    MyDefaultMember = AdomdMemberFromUniqueName(MyLevel.UniqueName & ".MEMBERS.Item(0)")
                     If Not MyDefaultMember Is Nothing AndAlso Not MyDefaultMember.Parent Is Nothing Then
                         MyMembers = MyCubeLevelMembers(MyLevel, MyDefaultMember.Parent)
                         If MyMembers.Count > 0 Then
@@ -204,7 +204,7 @@ Partial Public Class AdomdCube
                     ' first member's parent, the same as the limited mode.
                     If MyMembers.Count = 0 Then
                         MyFirstMember = Nothing
-                        MyFirstMember = GetAdomdMember(MyLevel.UniqueName & ".MEMBERS.Item(0)")
+                        MyFirstMember = AdomdMemberFromUniqueName(MyLevel.UniqueName & ".MEMBERS.Item(0)")
                         If Not MyFirstMember Is Nothing AndAlso Not MyFirstMember.Parent Is Nothing Then
                             MyMembers = MyCubeLevelMembers(MyLevel, MyFirstMember.Parent)
                             If MyMembers.Count > 0 Then
@@ -214,7 +214,7 @@ Partial Public Class AdomdCube
                     End If
                 End If
 
-                MyDatabase.DisConnect()
+                Database.DisConnect()
             Catch ex As Exception
             End Try
 
@@ -248,10 +248,10 @@ Partial Public Class AdomdCube
 
             'Loading all members
             Try
-                MyDatabase.ReConnect(MyException, True)
+                Database.ReConnect(MyException, True)
 
-                If Not MyDatabase.LoadAllMembers Then
-                    MyAdomdMember = GetAdomdMember(MyMember.UniqueName)
+                If Not Database.LoadAllMembers Then
+                    MyAdomdMember = AdomdMemberFromUniqueName(MyMember.UniqueName)
                     If MyAdomdMember Is Nothing Then
                         Return MyMembers
                     End If
@@ -273,7 +273,7 @@ Partial Public Class AdomdCube
                     If Not MyMember.ServerMember Is Nothing Then
                         MyAdomdMember = MyMember.ServerMember
                     Else
-                        MyAdomdMember = GetAdomdMember(MyMember.UniqueName)
+                        MyAdomdMember = AdomdMemberFromUniqueName(MyMember.UniqueName)
                     End If
 
                     If MyAdomdMember Is Nothing Then
@@ -288,7 +288,7 @@ Partial Public Class AdomdCube
                     ' If the stored member yields no children, the member is fetched again by
                     ' unique name and the load is tried once more.
                     If MyMembers.Count = 0 Then
-                        MyAdomdMember = GetAdomdMember(MyMember.UniqueName)
+                        MyAdomdMember = AdomdMemberFromUniqueName(MyMember.UniqueName)
                         If MyAdomdMember Is Nothing Then
                             Return MyMembers
                         End If
@@ -304,7 +304,7 @@ Partial Public Class AdomdCube
                     End If
                 End If
 
-                MyDatabase.DisConnect()
+                Database.DisConnect()
             Catch ex As Exception
             End Try
 

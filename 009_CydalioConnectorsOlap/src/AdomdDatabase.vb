@@ -14,7 +14,7 @@ Public Class AdomdDatabase
     End Sub
     Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
         Get
-            Return ObjectTypeEnum.Adomd_Database
+            Return ObjectTypeEnum.Database
         End Get
     End Property
     Public Overrides ReadOnly Property ActiveConnection As Object
@@ -237,13 +237,13 @@ Public Class AdomdDatabase
                     Dim MyCubeType As String = CStr(myAdomdCube.Properties("CUBE_TYPE").Value)
                     ' A CUBE_TYPE string other than these four leaves MyCube.Type unchanged.
                     If MyCubeType = "CUBE" Then
-                        MyCube.Type = CubeType.Cube
+                        MyCube.Type = CubeType.Standard
                     ElseIf MyCubeType = "DIMENSION" Then
                         MyCube.Type = CubeType.Dimension
                     ElseIf MyCubeType = "VIRTUAL CUBE" Then
-                        MyCube.Type = CubeType.VirtualCube
+                        MyCube.Type = CubeType.Virtual
                     ElseIf MyCubeType = "MEMORY CUBE" Then
-                        MyCube.Type = CubeType.MemoryCube
+                        MyCube.Type = CubeType.Memory
                     End If
                 ElseIf MyPropertyName = CubePropertyEnum.BASE_CUBE_NAME.ToString Then
                     With MyCube.OlapProperties
@@ -378,13 +378,13 @@ Public Class AdomdDatabase
                 ' LoadingCubes and CubesLoaded bracket the load. If an error occurs,
                 ' CubesLoaded is not raised and the collection keeps whatever was added before
                 ' the error.
-                Me.Server.OnConnectionStatus(ConnectionEnum.LoadingCubes, CObj(MyConnection))
+                Me.Server.OnConnectionStatus(ConnectionEnum.Cubes_Populating, CObj(MyConnection))
                 For Each MyDatabase As CubeDef In MyConnection.Cubes
                     Dim MyCubeNew As AdomdCube = New AdomdCube(Me, MyDatabase.Name)
                     Me.SetAdomdDefinition(MyDatabase, MyCubeNew)
                     Me.mvarCubes.Add(MyCubeNew)
                 Next
-                Me.Server.OnConnectionStatus(ConnectionEnum.CubesLoaded, CObj(MyConnection))
+                Me.Server.OnConnectionStatus(ConnectionEnum.Cubes_Populated, CObj(MyConnection))
             Catch ex As Exception
             End Try
             Return Me.mvarCubes

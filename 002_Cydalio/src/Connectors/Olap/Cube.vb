@@ -105,7 +105,7 @@ Namespace Connectors.Olap
         ''' <summary>
         ''' Read from the property bag; false when the property is absent or has no value.
         ''' </summary>
-        Public Property IsCube() As Boolean
+        Public Property IsCube() As Boolean Implements ICube.IsCube
             Get
                 Dim oProp As OlapProperty
 
@@ -418,7 +418,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Public Property Type() As CubeType
+        Public Property Type() As CubeType Implements ICube.Type
             Get
                 Return Me.mvarType
             End Get

@@ -29,6 +29,7 @@ Namespace Connectors.Olap
 		Public MustOverride ReadOnly Property Cubes() As Cubes
 		Public MustOverride ReadOnly Property Dimensions() As Dimensions
 		Public MustOverride ReadOnly Property IsConnected() As Boolean
+		Public Property LoadAllMembers As Boolean
 		Public MustOverride ReadOnly Property ActiveConnection() As Object
 		Public MustOverride ReadOnly Property ActiveConnectionString() As String
 

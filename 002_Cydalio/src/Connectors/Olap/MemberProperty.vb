@@ -104,6 +104,9 @@ Public Class MemberProperties
 
     End Sub
 
+    Public Function Add(ByVal MyName As String, ByVal MyType As Type, ByVal MyValue As Object) As Integer
+        Return Add(New MemberProperty With {.Name = MyName, .UniqueName = MyName, .Value = MyValue})
+    End Function
     ''' <summary>
     ''' Appends only when no item has the same UniqueName, ignoring case. When one does, the
     ''' position comes from IndexOf on this object, not from the name match.

@@ -32,6 +32,8 @@ Namespace Connectors.Olap
         Dimensions_Populated = 12
         Object_Checking = 13
         Object_Checked = 14
+        LoadingMember = 15
+        MemberLoaded = 16
     End Enum
 #End Region
 

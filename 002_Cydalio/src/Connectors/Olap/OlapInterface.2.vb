@@ -185,6 +185,8 @@ Namespace Connectors.Olap
         Sub Rebuild()
 
         Sub Rebuild(ByVal MySource As Object)
+        Property IsCube() As Boolean
+        Property Type() As CubeType
         Sub ResetConnection()
     End Interface
 

@@ -145,6 +145,7 @@ Namespace Connectors.Olap
         Public MustOverride Sub Disconnect(Optional ByVal MyClear As Boolean = False) Implements IServer.Disconnect
         Public MustOverride ReadOnly Property IsLocalCube As Boolean
         Public MustOverride ReadOnly Property ActiveConnectionString As String
+        Public MustOverride ReadOnly Property ActiveConnection As Object
         Protected MustOverride Sub RefreshConnection()
         Protected MustOverride Function GetLargeLevelTreshold() As Integer
         Protected MustOverride Sub SetConnectionString()
