@@ -28,7 +28,7 @@ Partial Public Class PowerPanels
 #Region "Pivot Table Style"
 
   ''' <summary>
-  ''' Lets the user pick a pivot table style from a dialog, then shows its name on RBPivotStyle and
+  ''' Lets the user pick a pivot table style from a dialog, then shows its name on RSBPivotStyle and
   ''' makes its cell style current.
   ''' </summary>
   Private Sub OnPivotStyleMore(ByVal MySender As Object, ByVal e As System.EventArgs)
@@ -75,18 +75,18 @@ Partial Public Class PowerPanels
     lStyleNames = String.Empty
 
     If lCellStyle IsNot Nothing Then
-      Me.RBPivotStyle.Tag = lItem
+      Me.RSBPivotStyle.Tag = lItem
       lStyleNames = CStr(lPivotTableStyle.GetThemeStyle(lItem))
 
     Else
-      Me.RBPivotStyle.Tag = Cydalio.Win.OLAP.PivotTableStyles.None
-      lCellStyle = CType(lPivotTableStyle.ThemeStylesGets(Me.RBPivotStyle.Tag), C1.Win.C1FlexGrid.CellStyle)
-      lStyleNames = CStr(lPivotTableStyle.GetThemeStyle(Me.RBPivotStyle.Tag))
+      Me.RSBPivotStyle.Tag = Cydalio.Win.OLAP.PivotTableStyles.None
+      lCellStyle = CType(lPivotTableStyle.ThemeStylesGets(Me.RSBPivotStyle.Tag), C1.Win.C1FlexGrid.CellStyle)
+      lStyleNames = CStr(lPivotTableStyle.GetThemeStyle(Me.RSBPivotStyle.Tag))
 
     End If
 
     ' "(none)" stays on the button when no cell style is found or the style name is empty.
-    Me.RBPivotStyle.Text = "(none)"
+    Me.RSBPivotStyle.Text = "(none)"
 
     If lCellStyle IsNot Nothing Then
       If Not String.IsNullOrEmpty(lStyleNames) Then
@@ -95,10 +95,10 @@ Partial Public Class PowerPanels
         ' Names over 20 characters show as their first 20 characters plus "...", so a 25-character
         ' name is shown in 23 characters.
         If Len(lStyleName) > 20 Then
-          Me.RBPivotStyle.Text = lStyleName.Substring(0, Math.Min(20, Len(lStyleName))) & "..."
+          Me.RSBPivotStyle.Text = lStyleName.Substring(0, Math.Min(20, Len(lStyleName))) & "..."
 
         Else
-          Me.RBPivotStyle.Text = lStyleNames
+          Me.RSBPivotStyle.Text = lStyleNames
 
         End If
       End If

@@ -39,13 +39,13 @@ Partial Public Class PowerPanels
         If objDocument IsNot Nothing Then
             Select Case True
                 ' Identity match against the ribbon's own buttons is tried first.
-                Case MySender Is btnHistoryPrevious
+                Case MySender Is RBHistoryPrevious
                     objDocument.GoPrevious()
-                Case MySender Is btnHistoryNext
+                Case MySender Is RBHistoryNext
                     objDocument.GoNext()
-                Case MySender Is btnHistoryFirst
+                Case MySender Is RBHistoryFirst
                     objDocument.GoFirst()
-                Case MySender Is btnHistoryLast
+                Case MySender Is RBHistoryLast
                     objDocument.GoLast()
                 ' Fallback for a different RibbonButton instance that carries the same Name as a
                 ' history button. The type test is exact, so subclasses of RibbonButton fall
@@ -54,13 +54,13 @@ Partial Public Class PowerPanels
                     strMenuName = CType(MySender, C1.Win.C1Ribbon.RibbonButton).Name
 
                     Select Case strMenuName
-                        Case btnHistoryPrevious.Name
+                        Case RBHistoryPrevious.Name
                             objDocument.GoPrevious()
-                        Case btnHistoryNext.Name
+                        Case RBHistoryNext.Name
                             objDocument.GoNext()
-                        Case btnHistoryFirst.Name
+                        Case RBHistoryFirst.Name
                             objDocument.GoFirst()
-                        Case btnHistoryLast.Name
+                        Case RBHistoryLast.Name
                             objDocument.GoLast()
                     End Select
             End Select
@@ -72,10 +72,10 @@ Partial Public Class PowerPanels
     ''' All four buttons are disabled first so they stay disabled when no history source is loaded.
     ''' </summary>
     Private Sub SetHistoryIcons(MyCurrentDocument As Cydalio.Win.OLAP.Source.IBaseDocument)
-        btnHistoryPrevious.Enabled = False
-        btnHistoryNext.Enabled = False
-        btnHistoryFirst.Enabled = False
-        btnHistoryLast.Enabled = False
+        RBHistoryPrevious.Enabled = False
+        RBHistoryNext.Enabled = False
+        RBHistoryFirst.Enabled = False
+        RBHistoryLast.Enabled = False
 
         Dim objDocument As Cydalio.Solutions.IQueryHistory = Nothing
 
@@ -93,10 +93,10 @@ Partial Public Class PowerPanels
         End Select
 
         If objDocument IsNot Nothing Then
-            btnHistoryPrevious.Enabled = objDocument.CanGoPrevious
-            btnHistoryNext.Enabled = objDocument.CanGoNext
-            btnHistoryFirst.Enabled = objDocument.CanGoFirst
-            btnHistoryLast.Enabled = objDocument.CanGoLast
+            RBHistoryPrevious.Enabled = objDocument.CanGoPrevious
+            RBHistoryNext.Enabled = objDocument.CanGoNext
+            RBHistoryFirst.Enabled = objDocument.CanGoFirst
+            RBHistoryLast.Enabled = objDocument.CanGoLast
         End If
     End Sub
 #End Region

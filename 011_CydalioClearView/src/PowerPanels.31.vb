@@ -45,24 +45,24 @@ Partial Public Class PowerPanels
 
         ' Every check is cleared first. The checked button is then taken from the chart's
         ' orientation after assignment, so the ribbon shows what the legend actually holds.
-        RBLegendOrientationAuto.Checked = False
-        RBLegendOrientationVertical.Checked = False
+        RTBLegendOrientationAuto.Checked = False
+        RTBLegendOrientationVertical.Checked = False
         RBLegendOrientationOption3.Checked = False
-        RBLegendOrientationHorizontal.Checked = False
+        RTBLegendOrientationHorizontal.Checked = False
         RBLegendOrientationOption4.Checked = False
 
         ' If the sender is none of the five buttons, the orientation is left as it was. The
         ' second Select then restores the matching check.
         Select Case True
-            Case MySender Is RBLegendOrientationAuto
+            Case MySender Is RTBLegendOrientationAuto
                 graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Auto
-            Case MySender Is RBLegendOrientationVertical
+            Case MySender Is RTBLegendOrientationVertical
                 graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Vertical
             Case MySender Is RBLegendOrientationOption3
                 ' Values 3 and 4 are cast from integers. They must match the casts in the
                 ' Select below, or no button ends up checked.
                 graph.Legend.Orientation = CType(3, C1.Win.C1Chart.LegendOrientationEnum)
-            Case MySender Is RBLegendOrientationHorizontal
+            Case MySender Is RTBLegendOrientationHorizontal
                 graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Horizontal
             Case MySender Is RBLegendOrientationOption4
                 graph.Legend.Orientation = CType(4, C1.Win.C1Chart.LegendOrientationEnum)
@@ -71,11 +71,11 @@ Partial Public Class PowerPanels
         ' If the orientation is none of these five values, every button stays unchecked.
         Select Case graph.Legend.Orientation
             Case C1.Win.C1Chart.LegendOrientationEnum.Auto
-                RBLegendOrientationAuto.Checked = True
+                RTBLegendOrientationAuto.Checked = True
             Case C1.Win.C1Chart.LegendOrientationEnum.Horizontal
-                RBLegendOrientationHorizontal.Checked = True
+                RTBLegendOrientationHorizontal.Checked = True
             Case C1.Win.C1Chart.LegendOrientationEnum.Vertical
-                RBLegendOrientationVertical.Checked = True
+                RTBLegendOrientationVertical.Checked = True
             Case CType(3, C1.Win.C1Chart.LegendOrientationEnum)
                 RBLegendOrientationOption3.Checked = True
             Case CType(4, C1.Win.C1Chart.LegendOrientationEnum)

@@ -38,13 +38,13 @@ Partial Public Class PowerPanels
         RBConditionalFormat.Enabled = False
         RBConditionalFormat.Tag = Nothing
 
-        RBExceptionsEdit.Items.Clear()
+        RMExceptionsEdit.Items.Clear()
         RBExceptionsRemove1.Items.Clear()
-        RBExceptionsView.Items.Clear()
+        RMExceptionsView.Items.Clear()
 
-        RBExceptionsEdit.Enabled = False
+        RMExceptionsEdit.Enabled = False
         RBExceptionsRemove1.Enabled = False
-        RBExceptionsView.Enabled = False
+        RMExceptionsView.Enabled = False
 
         RGNumericFormat.Enabled = False
         RGNumericFormat.Tag = Nothing
@@ -99,9 +99,9 @@ Partial Public Class PowerPanels
                 MyRemoveButton.Tag = MyPivotException
                 MyViewButton.Tag = MyPivotException
 
-                RBExceptionsEdit.Items.Add(MyEditButton)
+                RMExceptionsEdit.Items.Add(MyEditButton)
                 RBExceptionsRemove1.Items.Add(MyRemoveButton)
-                RBExceptionsView.Items.Add(MyViewButton)
+                RMExceptionsView.Items.Add(MyViewButton)
 
                 AddHandler MyEditButton.Click, AddressOf OnEditException
 
@@ -117,9 +117,9 @@ Partial Public Class PowerPanels
         ' set menus follow it.
         RBConditionalFormat.Enabled = Not (RBConditionalFormat.Tag Is Nothing)
 
-        RBExceptionsEdit.Enabled = RBExceptionsEdit.Items.Count > 0
+        RMExceptionsEdit.Enabled = RMExceptionsEdit.Items.Count > 0
         RBExceptionsRemove1.Enabled = RBExceptionsRemove1.Items.Count > 0
-        RBExceptionsView.Enabled = RBExceptionsView.Items.Count > 0 ' Enable only if any exceptions exist
+        RMExceptionsView.Enabled = RMExceptionsView.Items.Count > 0 ' Enable only if any exceptions exist
 
         RBDataBars.Enabled = RBConditionalFormat.Enabled
         RBIconSets.Enabled = RBConditionalFormat.Enabled

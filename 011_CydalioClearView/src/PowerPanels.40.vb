@@ -28,7 +28,7 @@ Partial Public Class PowerPanels
         ' matches none leaves the chart unchanged but still reaches InitialiseRibbon.
         Select Case True
 
-            Case MySender Is RBHeaderVisible
+            Case MySender Is RTBHeaderVisible
                 graph.Header.Visible = Not graph.Header.Visible
 
             Case MySender Is RBHeaderNorth
@@ -45,7 +45,7 @@ Partial Public Class PowerPanels
 
             Case MySender Is RMHeaderPosition
 
-            Case MySender Is RBFooterVisible
+            Case MySender Is RTBFooterVisible
                 graph.Footer.Visible = Not graph.Footer.Visible
 
             Case MySender Is RBFooterNorth

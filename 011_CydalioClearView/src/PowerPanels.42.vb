@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
     Private Sub CreateGraph2DLayoutMenus()
 
         'The Graph2D visual effect menus are created only once
-        If grpGraph2D3DEffect.Items.Count > 0 Then
+        If RGGraph2D3DEffect.Items.Count > 0 Then
             ' The guard keys on the 3D Effect group only: once it holds items, the method
             ' exits. Running it again would put new controls into the fields and add
             ' duplicates to every group. If this group is ever emptied while the others keep
@@ -64,13 +64,13 @@ Partial Public Class PowerPanels
         shpGraph2DRTBVisualEffectsShapeEdge = New C1.Win.C1Ribbon.RibbonToggleButton()
 
         '============= Graph2D 3D EFFECTS =================
-        grpGraph2D3DEffect.Items.Add(iuGraph2DDepth)
-        grpGraph2D3DEffect.Items.Add(iuGraph2DElevation)
-        grpGraph2D3DEffect.Items.Add(iuGraph2DRotation)
+        RGGraph2D3DEffect.Items.Add(iuGraph2DDepth)
+        RGGraph2D3DEffect.Items.Add(iuGraph2DElevation)
+        RGGraph2D3DEffect.Items.Add(iuGraph2DRotation)
         ' A group's Name and Text can be set after its items are added, because neither
         ' changes the items it already holds.
-        grpGraph2D3DEffect.Name = "RGGraph2D3DEffect"
-        grpGraph2D3DEffect.Text = "3D Effect"
+        RGGraph2D3DEffect.Name = "RGGraph2D3DEffect"
+        RGGraph2D3DEffect.Text = "3D Effect"
 
         ' The trailing spaces pad the short labels so that the 20-wide text areas in this
         ' group line up; keep the padding when changing captions.

@@ -299,8 +299,8 @@ Partial Public Class PowerPanels
 
       ' The two orientation buttons are always set to opposite states from the one Landscape
       ' value.
-      rtbPortrait.Pressed = Not mobjPageSettings.Landscape
-      rtbLandscape.Pressed = mobjPageSettings.Landscape
+      RBPortrait.Pressed = Not mobjPageSettings.Landscape
+      RBLandscape.Pressed = mobjPageSettings.Landscape
 
       rtbPrintHeader.Text = mobjPageSettings.HeaderText
       rtbPrintFooter.Text = mobjPageSettings.FooterText
