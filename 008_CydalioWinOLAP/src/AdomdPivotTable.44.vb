@@ -69,7 +69,7 @@ Partial Public Class AdomdPivotTable
         ' id. A selected measure listed twice still counts twice.
         For Each mySelectedMeasure In MyPrimaryMeasures
             For Each MyPivotMeasure In Me.PivotQueryProfile.PivotMeasures
-                If mySelectedMeasure.Id = MyPivotMeasure.Id Then
+                If mySelectedMeasure.Name = MyPivotMeasure.Name Then
                     MatchCount += 1
                     Exit For
                 End If
@@ -99,7 +99,7 @@ Partial Public Class AdomdPivotTable
             ' order.
             For Each mySelectedMeasure In MyPrimaryMeasures
                 For Each MyPivotMeasure In Me.PivotQueryProfile.PivotMeasures
-                    If MyPivotMeasure.Id = mySelectedMeasure.Id Then
+                    If MyPivotMeasure.Name = mySelectedMeasure.Name Then
                         MyMeasures.Add(New RangeMeasure(MyPivotMeasure))
                     End If
                 Next
@@ -129,7 +129,7 @@ Partial Public Class AdomdPivotTable
                             Else
                                 MyPivotMeasure = Me.PivotQueryProfile.PivotMeasures.Item(0)
                             End If
-                            If Not MyPivotMeasure Is Nothing Then MyMeasureMember = MyMeasures(MyPivotMeasure.Id)
+                            If Not MyPivotMeasure Is Nothing Then MyMeasureMember = MyMeasures(MyPivotMeasure.Name)
                             If Not MyPivotMeasure Is Nothing AndAlso Not MyMeasureMember Is Nothing Then
                                 MyRow = New RangeRow(MyMeasures)
                                 'Construction de l'identifiant de la ligne
@@ -154,7 +154,7 @@ Partial Public Class AdomdPivotTable
                                 ' for that measure.
                                 If Not mCell Is Nothing AndAlso Not mCell.Value Is Nothing Then
                                     'Ajout de la valeur à la ligne en cours
-                                    MyRow.Items.Item(MyPivotMeasure.Id).Add(mCell)
+                                    MyRow.Items.Item(MyPivotMeasure.Name).Add(mCell)
                                 End If
                             End If
                         Next
@@ -174,7 +174,7 @@ Partial Public Class AdomdPivotTable
                             Else
                                 MyPivotMeasure = Me.PivotQueryProfile.PivotMeasures.Item(0)
                             End If
-                            If Not MyPivotMeasure Is Nothing Then MyMeasureMember = MyMeasures(MyPivotMeasure.Id)
+                            If Not MyPivotMeasure Is Nothing Then MyMeasureMember = MyMeasures(MyPivotMeasure.Name)
                             If Not MyPivotMeasure Is Nothing AndAlso Not MyMeasureMember Is Nothing Then
                                 MyRow = New RangeRow(MyMeasures)
                                 'Construction de l'identifiant de la ligne
@@ -193,7 +193,7 @@ Partial Public Class AdomdPivotTable
                                 mCell = mvarCellSet.Cells(i, AxeIndex)
                                 If Not mCell Is Nothing AndAlso Not mCell.Value Is Nothing Then
                                     'Ajout de la valeur à la ligne en cours
-                                    MyRow.Items.Item(MyPivotMeasure.Id).Add(mCell)
+                                    MyRow.Items.Item(MyPivotMeasure.Name).Add(mCell)
                                 End If
                             End If
                         Next

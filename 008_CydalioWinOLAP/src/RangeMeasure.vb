@@ -20,12 +20,12 @@ Public Class RangeMeasures
     Inherits List(Of RangeMeasure)
 
     ''' <summary>
-    ''' The measure whose PivotMeasure has this Id, or Nothing.
+    ''' The measure whose PivotMeasure has this Name, or Nothing.
     ''' </summary>
     Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As RangeMeasure
         Get
             For Each obj As RangeMeasure In Me
-                If obj.PivotMeasure.Id = Mykey Then Return obj
+                If obj.PivotMeasure.Name = Mykey Then Return obj
             Next
             Return Nothing
         End Get
