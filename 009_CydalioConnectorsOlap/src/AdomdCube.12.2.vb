@@ -94,11 +94,11 @@ Partial Public Class AdomdCube
                         For Each MyPosition As DA.Position In MyCellSet.Axes(1).Positions
                             If MyPosition.Members.Count > 0 Then
                                 For Each MyTypicalMember As DA.Member In MyPosition.Members
-                                    MyLevel = GetLevel(MyTypicalMember.LevelName)
+                                    MyLevel = LevelFromUniqueName(MyTypicalMember.LevelName)
                                     MyNewMember = New Member(MyLevel)
                                     ' Tag keeps the ADOMD member object the values were copied
                                     ' from.
-                                    MyNewMember.Tag = MyTypicalMember
+                                    MyNewMember.ServerMember = MyTypicalMember
                                     MyNewMember.UniqueName = MyTypicalMember.UniqueName
                                     MyNewMember.Name = MyTypicalMember.Name
                                     MyNewMember.Caption = MyTypicalMember.Caption
@@ -189,9 +189,9 @@ Partial Public Class AdomdCube
                         For Each MyPosition As DA.Position In MyCellSet.Axes(0).Positions
                             If MyPosition.Members.Count > 0 Then
                                 For Each MyMember As DA.Member In MyPosition.Members
-                                    MyLevel = GetLevel(MyMember.LevelName)
+                                    MyLevel = LevelFromUniqueName(MyMember.LevelName)
                                     MyNewMember = New Member(MyLevel)
-                                    MyNewMember.Tag = MyMember
+                                    MyNewMember.ServerMember = MyMember
                                     MyNewMember.UniqueName = MyMember.UniqueName
                                     MyNewMember.Name = MyMember.Name
                                     MyNewMember.Caption = MyMember.Caption

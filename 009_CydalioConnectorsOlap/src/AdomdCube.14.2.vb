@@ -65,7 +65,7 @@ End Property
 
                                     ' The level is looked up by the ADOMD level name, so that name
                                     ' must exist in this cube's Levels collection.
-                                    MyInnerCateryLevel = CType(Me.Levels(MyAdomdMember.LevelName), Level)
+                                    MyInnerCateryLevel = Me.LevelFromUniqueName(MyAdomdMember.LevelName)
 
                                     MyInnerMember = New Member(MyInnerCateryLevel)
 
@@ -164,7 +164,7 @@ End Property
 
                                 For Each MyAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member In MyAdomdPosition.Members
 
-                                    MyLevelCategory = CType(Me.Levels(MyAdomdMember.LevelName), Level)
+                                    MyLevelCategory = Me.LevelFromUniqueName(MyAdomdMember.LevelName)
 
                                     aCategory = New Member(MyLevelCategory)
                                     aCategory.ServerMember = MyAdomdMember

@@ -75,7 +75,7 @@ Partial Public Class AdomdCube : Inherits Cube
                                                 End If
                                             Case DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString
                                                 If Not .Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value Is Nothing Then
-                                                    pDimension.DefaultHierarchy = CStr(.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value)
+                                                    pDimension.DefaultHierarchyName = CStr(.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value)
                                                 End If
                                             Case DimensionPropertyEnum.IS_VIRTUAL.ToString
                                                 If Not .Properties(DimensionPropertyEnum.IS_VIRTUAL.ToString).Value Is Nothing Then

@@ -15,16 +15,16 @@ Partial Public Class AdomdCube
     Try
       ' Works on a disposable copy built from the shared connection, so opening it and switching
       ' its database leave FCurrentConnection as it was.
-      Using cn As New AdomdConnection(CType(FCurrentConnection, AdomdConnection))
+      Using cn As New AdomdConnection(CType(Database.ActiveConnection, AdomdConnection))
 
         If cn.State = ConnectionState.Closed Then cn.Open()
 
         ' If Open fails without throwing, nothing is read.
         If cn.State = ConnectionState.Open Then
-          cn.ChangeDatabase(Database)
+          cn.ChangeDatabase(Database.Name)
 
           Dim r As New AdomdRestrictionCollection
-          r.Add(New AdomdRestriction("CUBE_NAME", CubeName))
+          r.Add(New AdomdRestriction("CUBE_NAME", Name))
           r.Add(New AdomdRestriction("DIMENSION_UNIQUE_NAME", MyMember.Dimension.UniqueName))
           r.Add(New AdomdRestriction("HIERARCHY_UNIQUE_NAME", MyMember.Hierarchy.UniqueName))
           r.Add(New AdomdRestriction("LEVEL_UNIQUE_NAME", MyMember.Level.UniqueName))
@@ -70,15 +70,15 @@ Partial Public Class AdomdCube
     Dim r As New AdomdRestrictionCollection
     Try
       ' With no connection, an empty collection is returned rather than an error.
-      If FCurrentConnection Is Nothing Then
+      If Database.ActiveConnection Is Nothing Then
         Return FHierarchies
       End If
-      Dim cn As AdomdConnection = CType(FCurrentConnection, AdomdConnection)
+      Dim cn As AdomdConnection = CType(Database.ActiveConnection, AdomdConnection)
       If cn.State = ConnectionState.Closed Then cn.Open()
 
-      cn.ChangeDatabase(Database)
+      cn.ChangeDatabase(Database.Name)
 
-      r.Add(New AdomdRestriction("CUBE_NAME", CubeName))
+      r.Add(New AdomdRestriction("CUBE_NAME", Name))
       r.Add(New AdomdRestriction("DIMENSION_UNIQUE_NAME", MyDim.UniqueName))
 
       Dim MyTable As DataTable = Nothing
@@ -108,11 +108,11 @@ Partial Public Class AdomdCube
         If Not StrDsNtg(MyRow("DIMENSION_TYPE")) = String.Empty Then
           ' A failed conversion here or below lands in the catch. Hierarchies added from earlier
           ' rows are still returned, and the rest are dropped.
-          MyHierarchy.HierarchyType = CType(MyRow("DIMENSION_TYPE"), DimensionTypeEnum)
+          MyHierarchy.DimensionType = CType(MyRow("DIMENSION_TYPE"), DimensionTypeEnum)
         End If
 
         If Not StrDsNtg(MyRow("HIERARCHY_CARDINALITY")) = String.Empty Then
-          MyHierarchy.HierarchyCardinality = CInt(MyRow("HIERARCHY_CARDINALITY"))
+          MyHierarchy.Cardinality = CInt(MyRow("HIERARCHY_CARDINALITY"))
         End If
 
         If Not StrDsNtg(MyRow("DEFAULT_MEMBER")) = String.Empty Then
@@ -132,11 +132,11 @@ Partial Public Class AdomdCube
         End If
 
         If Not StrDsNtg(MyRow("IS_READWRITE")) = String.Empty Then
-          MyHierarchy.IsWriteable = CBool(MyRow("IS_READWRITE"))
+          MyHierarchy.IsReadWrite = CBool(MyRow("IS_READWRITE"))
         End If
 
         If Not StrDsNtg(MyRow("DIMENSION_IS_VISIBLE")) = String.Empty Then
-          MyHierarchy.Visible = CBool(MyRow("DIMENSION_IS_VISIBLE"))
+          MyHierarchy.IsVisble = CBool(MyRow("DIMENSION_IS_VISIBLE"))
         End If
 
         If Not StrDsNtg(MyRow("HIERARCHY_ORDINAL")) = String.Empty Then
@@ -144,7 +144,7 @@ Partial Public Class AdomdCube
         End If
 
         If Not StrDsNtg(MyRow("DIMENSION_IS_SHARED")) = String.Empty Then
-          MyHierarchy.Shared = CBool(MyRow("DIMENSION_IS_SHARED"))
+          MyHierarchy.DimensionIsShared = CBool(MyRow("DIMENSION_IS_SHARED"))
         End If
 
         ' The row indexer throws for a column the table lacks, which would abandon the remaining
@@ -171,15 +171,15 @@ Partial Public Class AdomdCube
     Dim MyDimName As String = Nothing
 
     Try
-      Using cn As New AdomdConnection(CType(FCurrentConnection, AdomdConnection))
+      Using cn As New AdomdConnection(CType(Database.ActiveConnection, AdomdConnection))
 
         If cn.State = ConnectionState.Closed Then cn.Open()
 
         If cn.State = ConnectionState.Open Then
-          cn.ChangeDatabase(Database)
+          cn.ChangeDatabase(Database.Name)
           Dim r As New AdomdRestrictionCollection
 
-          r.Add(New AdomdRestriction("CUBE_NAME", CubeName))
+          r.Add(New AdomdRestriction("CUBE_NAME", Name))
           r.Add(New AdomdRestriction("MEASUREGROUP_NAME", MyMeasureGroup.Name))
 
           Dim t As DataTable = Nothing

@@ -28,7 +28,7 @@ Partial Public Class AdomdCube
             Dim Temp As Boolean = String.IsNullOrEmpty(Database.ConnectionString)
 
             If Temp = True Then
-                Database.Connect()
+                Database.Connect(Nothing)
             End If
 
             ServerConnection = New AdomdConnection
@@ -128,7 +128,7 @@ Partial Public Class AdomdCube
 
                                         Case DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString
                                             If Not MyDimension.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value Is Nothing Then
-                                                NewDimension.DefaultHierarchy = CStr(MyDimension.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value)
+                                                NewDimension.DefaultHierarchyName = CStr(MyDimension.Properties(DimensionPropertyEnum.DEFAULT_HIERARCHY.ToString).Value)
                                             End If
 
                                         Case DimensionPropertyEnum.IS_VIRTUAL.ToString

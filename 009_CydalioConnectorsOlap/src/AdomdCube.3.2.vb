@@ -87,7 +87,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                                             End If
                                         Case HierarchyPropertyEnum.HIERARCHY_CARDINALITY.ToString
                                             If Not IsDBNull(MyAdomdMember2.Properties("HIERARCHY_CARDINALITY").Value) Then
-                                                MyHierarchy.HierarchyCardinality = CInt(MyAdomdMember2.Properties("HIERARCHY_CARDINALITY").Value)
+                                                MyHierarchy.Cardinality = CInt(MyAdomdMember2.Properties("HIERARCHY_CARDINALITY").Value)
                                             End If
                                         Case HierarchyPropertyEnum.DEFAULT_MEMBER.ToString
                                             If Not IsDBNull(MyAdomdMember2.Properties("DEFAULT_MEMBER").Value) Then
@@ -118,7 +118,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                                             End If
                                         Case HierarchyPropertyEnum.HIERARCHY_ORDINAL.ToString
                                             If Not IsDBNull(MyAdomdMember2.Properties("HIERARCHY_ORDINAL").Value) Then
-                                                MyHierarchy.HierarchyOrdinal = CInt(MyAdomdMember2.Properties("HIERARCHY_ORDINAL").Value)
+                                                MyHierarchy.Ordinal = CInt(MyAdomdMember2.Properties("HIERARCHY_ORDINAL").Value)
                                             End If
                                         Case HierarchyPropertyEnum.DIMENSION_IS_SHARED.ToString
                                             If Not IsDBNull(MyAdomdMember2.Properties("DIMENSION_IS_SHARED").Value) Then
@@ -186,10 +186,10 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
 
                         ' Depth holds the ADOMD LevelNumber. LevelType and SubType both hold
                         ' the same integer value of MyAdomdLevel.LevelType.
-                        MyLevel.ExtendedProperties.Add("Depth", GetType(Integer), MyAdomdLevel.LevelNumber)
-                        MyLevel.ExtendedProperties.Add("LevelType", GetType(Integer), CInt(MyAdomdLevel.LevelType))
-                        MyLevel.ExtendedProperties.Add("MemberCount", GetType(Integer), MyAdomdLevel.MemberCount)
-                        MyLevel.ExtendedProperties.Add("SubType", GetType(Integer), CInt(MyAdomdLevel.LevelType))
+                        MyLevel.OlapProperties.SetProperty("Depth", GetType(Integer), MyAdomdLevel.LevelNumber)
+                        MyLevel.OlapProperties.SetProperty("LevelType", GetType(Integer), CInt(MyAdomdLevel.LevelType))
+                        MyLevel.OlapProperties.SetProperty("MemberCount", GetType(Integer), MyAdomdLevel.MemberCount)
+                        MyLevel.OlapProperties.SetProperty("SubType", GetType(Integer), CInt(MyAdomdLevel.LevelType))
 
                         ' A collection is created for every level, so the LevelProperties
                         ' extended property is always present. It is empty when the ADOMD
@@ -216,7 +216,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                         End If
 
                         ' The collection is attached only after it is fully filled.
-                        MyLevel.ExtendedProperties.Add("LevelProperties", GetType(LevelProperties), MyLevelProperties)
+                        MyLevel.OlapProperties.SetProperty("LevelProperties", GetType(LevelProperties), MyLevelProperties)
                         ' The level joins MyHierarchy.Levels before measures are extracted, so
                         ' ExtractMeasures already sees it in its hierarchy.
                         MyHierarchy.Levels.Add(MyLevel)

@@ -70,7 +70,7 @@ Partial Public Class AdomdCube
                         For Each oPosition In oColumns.Positions
                             For Each oAdomdMember In oPosition.Members
 
-                                vLevel = Me.GetLevel(oAdomdMember.LevelName)
+                                vLevel = Me.LevelFromUniqueName(oAdomdMember.LevelName)
 
                                 ' Members whose level this cube does not know are skipped and
                                 ' produce no filter.
@@ -122,7 +122,7 @@ Partial Public Class AdomdCube
 
         vMember = Nothing
 
-        vLevel = Me.GetLevel(MyAdomdMember.LevelName)
+        vLevel = Me.LevelFromUniqueName(MyAdomdMember.LevelName)
 
         If Not vLevel Is Nothing Then
             vMember = New Member(vLevel)

@@ -56,7 +56,7 @@ Partial Public Class AdomdCube
             If aTemp IsNot Nothing AndAlso aTemp.Length > 0 Then
                 val = aTemp(UBound(aTemp))
             End If
-            pRet.FolderName = val
+            pRet.DisplayFolder = val
         End If
 
         ' This runs after the graphics were copied from the KPI object, so a non-null property
@@ -67,19 +67,19 @@ Partial Public Class AdomdCube
                 If sPropertyName = "KPI_VALUE" Then
                     ' DBNull values are skipped, which leaves any value already assigned in place.
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_VALUE").Value) Then
-                        pRet.Value = CStr(MyAdoMdKPI.Properties("KPI_VALUE").Value)
+                        pRet.ValueExpression = CStr(MyAdoMdKPI.Properties("KPI_VALUE").Value)
                     End If
                 ElseIf sPropertyName = "KPI_GOAL" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_GOAL").Value) Then
-                        pRet.Goal = CStr(MyAdoMdKPI.Properties("KPI_GOAL").Value)
+                        pRet.GoalExpression = CStr(MyAdoMdKPI.Properties("KPI_GOAL").Value)
                     End If
                 ElseIf sPropertyName = "KPI_STATUS" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_STATUS").Value) Then
-                        pRet.Status = CStr(MyAdoMdKPI.Properties("KPI_STATUS").Value)
+                        pRet.StatusExpression = CStr(MyAdoMdKPI.Properties("KPI_STATUS").Value)
                     End If
                 ElseIf sPropertyName = "KPI_TREND" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_TREND").Value) Then
-                        pRet.Trend = CStr(MyAdoMdKPI.Properties("KPI_TREND").Value)
+                        pRet.TrendExpression = CStr(MyAdoMdKPI.Properties("KPI_TREND").Value)
                     End If
                 ElseIf sPropertyName = "KPI_STATUS_GRAPHIC" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_STATUS_GRAPHIC").Value) Then
@@ -91,7 +91,7 @@ Partial Public Class AdomdCube
                     End If
                 ElseIf sPropertyName = "KPI_WEIGHT" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("KPI_WEIGHT").Value) Then
-                        pRet.Weight = CStr(MyAdoMdKPI.Properties("KPI_WEIGHT").Value)
+                        pRet.WeightExpression = CStr(MyAdoMdKPI.Properties("KPI_WEIGHT").Value)
                     End If
                 ElseIf sPropertyName = "MEASURE_GROUP_NAME" Then
                     If Not IsDBNull(MyAdoMdKPI.Properties("MEASURE_GROUP_NAME").Value) Then

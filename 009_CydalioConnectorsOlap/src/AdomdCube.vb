@@ -87,7 +87,7 @@ Partial Public Class AdomdCube
                 ' This block runs even when the extraction above failed. Measure group
                 ' dimensions are only built when a measures level exists and the server
                 ' reports a major version above zero.
-                Dim MyLevel As Level = SystemDimensionMeasures()
+                Dim MyLevel As Level = MeasureLevel
                 If Not MyLevel Is Nothing Then
                     If Server.MajorVersion > 0 Then
                         Dim MyMeasureGroups As MeasureGroups = MyLevel.UserMeasureGroups
@@ -199,7 +199,7 @@ Partial Public Class AdomdCube
                         Return MyMembers
                     End If
 
-                    MyMembers = MyCubeLevelMembers(MyLevel, MyAdomdLevel)
+                    MyMembers = GetAdomdMembers(MyLevel, MyAdomdLevel)
                     ' If the full load yields nothing, it falls back to the members under the
                     ' first member's parent, the same as the limited mode.
                     If MyMembers.Count = 0 Then
@@ -261,7 +261,7 @@ Partial Public Class AdomdCube
                         Return MyMembers
                     End If
 
-                    MyMembers = MyCubeMembers(MyMember, MyAdomdMember)
+                    MyMembers = GetAdomdMembers(MyMember, MyAdomdMember)
                     If MyMembers.Count > 0 Then
                         ' The ADOMD member is kept only when it produced children, so later
                         ' calls can reuse it.
@@ -284,7 +284,7 @@ Partial Public Class AdomdCube
                         Return MyMembers
                     End If
 
-                    MyMembers = MyCubeMembers(MyMember, MyAdomdMember)
+                    MyMembers = GetAdomdMembers(MyMember, MyAdomdMember)
                     ' If the stored member yields no children, the member is fetched again by
                     ' unique name and the load is tried once more.
                     If MyMembers.Count = 0 Then
@@ -297,7 +297,7 @@ Partial Public Class AdomdCube
                             Return MyMembers
                         End If
 
-                        MyMembers = MyCubeMembers(MyMember, MyAdomdMember)
+                        MyMembers = GetAdomdMembers(MyMember, MyAdomdMember)
                         If MyMembers.Count > 0 Then
                             MyMember.ServerMember = MyAdomdMember
                         End If

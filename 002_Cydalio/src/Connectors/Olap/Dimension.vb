@@ -775,6 +775,7 @@ Namespace Connectors.Olap
         ''' <summary>
         ''' Returns the stored object as it is, or Nothing when absent.
         ''' </summary>
+        Public Property LastProcessed As Date
         Public Property ServerDimension() As Object
             Get
                 Dim MyProperty As OlapProperty

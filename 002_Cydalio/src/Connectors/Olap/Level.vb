@@ -212,6 +212,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        Public Property ParentMember As Object
         Public Property ServerLevel() As Object
             Get
                 Dim mvarProperty As Cydalio.Connectors.Olap.OlapProperty

@@ -112,6 +112,11 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        Public ReadOnly Property MajorVersion As Integer
+            Get
+                Return CInt(Int(Val(ServerVersion)))
+            End Get
+        End Property
         Public ReadOnly Property ServerVersion As String
             Get
                 Dim MyOlapProperty As OlapProperty = Me.OlapProperties("ProviderVersion")
