@@ -99,7 +99,7 @@ Partial Public Class AdomdCube
 
                 ' The comparison is ordinal and case-sensitive. Non-default members get no
                 ' IsDefault attribute at all, not a False value.
-                If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultMember) Then
+                If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultHierarchy.DefaultMember) Then
                     CurrentMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 
@@ -209,7 +209,7 @@ Partial Public Class AdomdCube
 
                 CurrentMember.MemberProperties.Add("ChildCount", GetType(Long), ParentMember.ChildCount)
 
-                If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultMember) Then
+                If String.Equals(CurrentMember.UniqueName, MyParentMember.Dimension.DefaultHierarchy.DefaultMember) Then
                     CurrentMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                 End If
 

@@ -21,7 +21,7 @@ Partial Public Class AdomdCube
     Member = Nothing
 
     ' Look for the member in the cache first
-    Member = Me.MemberCache.Item(MemberUniqueName)
+    Member = Me.CachedMembers.Item(MemberUniqueName)
 
     IsValid = Not Member Is Nothing
     If IsValid Then
@@ -73,7 +73,7 @@ Partial Public Class AdomdCube
     ' Failed lookups are never cached, so the next call queries the server again.
     IsValid = Not Member Is Nothing
     If IsValid Then
-      Me.MemberCache.Add(Member)
+      Me.CachedMembers.Add(Member)
     End If
 
     Return Member
@@ -124,7 +124,7 @@ Partial Public Class AdomdCube
     ErrorInfo = Nothing
 
     ' Get a new connection to avoid disturbing the client connection state
-    Connection = New ADOMD.AdomdConnection(Me.Server.Connection)
+    Connection = New ADOMD.AdomdConnection(Me.Server.ConnectionString)
 
     ' The connection is opened only from Closed. Any state other than Open afterwards skips the
     ' query and returns Nothing.

@@ -162,7 +162,7 @@ Partial Public Class AdomdCube
                                 ' The unique name is the bare name in brackets, so "Top10"
                                 ' becomes "[Top10]".
                                 mvarNamedSet.UniqueName = "[" & _NamedSet.Name & "]"
-                                mvarNamedSet.Expression = _NamedSet.Expression
+                                mvarNamedSet.SetExpression = _NamedSet.Expression
 
                                 ' Lookup & set named set properties.
 
@@ -176,22 +176,22 @@ Partial Public Class AdomdCube
                                             ' Property names are compared with the enum member
                                             ' names as strings, so the server's names must match
                                             ' them exactly.
-                                            Case NamedSetPropertyEnum.Dimension.ToString
+                                            Case NamedSetPropertyEnum.DIMENSIONS.ToString
                                                 If Not IsNothing(_Property.Value) Then
-                                                    mvarNamedSet.Dimension = CStr(_NamedSet.Properties(7).Value)
+                                                    mvarNamedSet.SetDimensions = CStr(_NamedSet.Properties(7).Value)
                                                 End If
 
-                                            Case NamedSetPropertyEnum.Caption.ToString
+                                            Case NamedSetPropertyEnum.SET_CAPTION.ToString
                                                 If Not IsNothing(_Property.Value) Then
                                                     mvarNamedSet.Caption = CStr(_NamedSet.Properties(8).Value)
                                                 End If
 
                                             Case NamedSetPropertyEnum.Scope.ToString
                                                 If Not IsNothing(_Property.Value) Then
-                                                    mvarNamedSet.ScopeType = CType(_NamedSet.Properties(4).Value, NamedSetScopeType)
+                                                    mvarNamedSet.SetScope = CType(_NamedSet.Properties(4).Value, NamedSetScopeType)
                                                 End If
 
-                                            Case NamedSetPropertyEnum.DisplayFolder.ToString
+                                            Case NamedSetPropertyEnum.SET_DISPLAY_FOLDER.ToString
                                                 ' The display folder is kept only when the server
                                                 ' type is known.
                                                 If Not IsNothing(_Property.Value) AndAlso Me.Server.ServerType <> OlapServerType.None Then

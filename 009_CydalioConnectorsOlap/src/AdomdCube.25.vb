@@ -378,17 +378,4 @@ Partial Public Class AdomdCube
         DirectCast(measures, System.Collections.Generic.List(Of Measure)).Clear()
     End Sub
 
-    Friend Shared Function StrDsNtg(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return String.Empty
-        Return CStr(value)
-    End Function
-
-    Friend Shared Function CleanNameString(ByVal value As Object) As String
-        Return StrDsNtg(value).Trim()
-    End Function
-
-    Friend Shared Function nzString(ByVal value As Object) As Boolean
-        Return String.IsNullOrEmpty(StrDsNtg(value))
-    End Function
-
 End Class

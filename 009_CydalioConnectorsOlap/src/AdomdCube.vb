@@ -161,7 +161,7 @@ Partial Public Class AdomdCube
             Try
                 ' Members already held for the level are returned without contacting the
                 ' server. An empty result falls through to a server query.
-                MyMembers = MyDimensionMembers(MyLevel)
+                MyMembers = GetCachedMembers(MyLevel)
                 If MyMembers.Count > 0 Then
                     Return MyMembers
                 End If
@@ -179,7 +179,7 @@ Partial Public Class AdomdCube
                     MyDefaultMember = Nothing
                     MyDefaultMember = AdomdMemberFromUniqueName(MyLevel.UniqueName & ".MEMBERS.Item(0)")
                     If Not MyDefaultMember Is Nothing AndAlso Not MyDefaultMember.Parent Is Nothing Then
-                        MyMembers = MyCubeLevelMembers(MyLevel, MyDefaultMember.Parent)
+                        MyMembers = GetAdomdMembers(MemberFromUniqueName(MyDefaultMember.Parent.UniqueName), MyDefaultMember.Parent)
                         If MyMembers.Count > 0 Then
                             ' ParentMember records which parent the list was limited to. It is
                             ' set only when that parent produced members.
@@ -206,7 +206,7 @@ Partial Public Class AdomdCube
                         MyFirstMember = Nothing
                         MyFirstMember = AdomdMemberFromUniqueName(MyLevel.UniqueName & ".MEMBERS.Item(0)")
                         If Not MyFirstMember Is Nothing AndAlso Not MyFirstMember.Parent Is Nothing Then
-                            MyMembers = MyCubeLevelMembers(MyLevel, MyFirstMember.Parent)
+                            MyMembers = GetAdomdMembers(MemberFromUniqueName(MyFirstMember.Parent.UniqueName), MyFirstMember.Parent)
                             If MyMembers.Count > 0 Then
                                 MyLevel.ParentMember = MyFirstMember.Parent
                             End If
@@ -238,7 +238,7 @@ Partial Public Class AdomdCube
             Try
                 ' Children already held for the member are returned first. Only an empty
                 ' result goes to the server.
-                MyMembers = MyCubeMembers(MyMember)
+                MyMembers = GetCachedMembers(MyMember)
                 If MyMembers.Count > 0 Then
                     Return MyMembers
                 End If
@@ -311,6 +311,35 @@ Partial Public Class AdomdCube
             Return MyMembers
         End Get
     End Property
+
+    Private Function GetCachedMembers(ByVal MyLevel As Level) As Members
+        Dim MyMembers As New Members
+        For Each MyMember As Member In CachedMembers
+            If MyMember.Level Is MyLevel Then MyMembers.Add(MyMember)
+        Next
+        Return MyMembers
+    End Function
+
+    Private Function GetCachedMembers(ByVal MyParentMember As Member) As Members
+        Dim MyMembers As New Members
+        For Each MyMember As Member In CachedMembers
+            If MyMember.ServerMember IsNot Nothing AndAlso MyMember.ServerMember.Parent IsNot Nothing AndAlso MyMember.ServerMember.Parent.UniqueName = MyParentMember.UniqueName Then MyMembers.Add(MyMember)
+        Next
+        Return MyMembers
+    End Function
+
+    Friend Shared Function StrDsNtg(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return String.Empty
+        Return CStr(value)
+    End Function
+
+    Friend Shared Function CleanNameString(ByVal value As Object) As String
+        Return StrDsNtg(value).Trim()
+    End Function
+
+    Friend Shared Function nzString(ByVal value As Object) As Boolean
+        Return String.IsNullOrEmpty(StrDsNtg(value))
+    End Function
 
 #End Region
 

@@ -212,6 +212,14 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        Public Property Custom(ByVal MyName As String, ByVal MyType As Type) As Object
+            Get
+                Return If(OlapProperties(MyName) Is Nothing, Nothing, OlapProperties(MyName).Value)
+            End Get
+            Set(value As Object)
+                SetProperty(MyName, MyType, value)
+            End Set
+        End Property
         Public Property ParentMember As Object
         Public Property ServerLevel() As Object
             Get
