@@ -49,7 +49,7 @@ Imports PowerPanels.Repositories
 
 Partial Public Class OlapReportBuilder
     Inherits C1.Win.C1Ribbon.C1RibbonForm
-    Implements Cydalio.Common.IStatusBar, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.ISuperToolTip, Cydalio.Solutions.IQueryHistory, Cydalio.Common.IColorSchema, Cydalio.Common.IImageList
+    Implements IStatusBar, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.ISuperToolTip, Cydalio.Solutions.IQueryHistory, Cydalio.Common.IColorSchema, Cydalio.Common.IImageList
     Implements IDesignOlapReport
 
 
@@ -65,7 +65,7 @@ Partial Public Class OlapReportBuilder
     ''' Shows the server, database and cube of the current pivot report in the status bar, or
     ''' placeholders when there is none.
     ''' </summary>
-    Public Sub SetStatusBarMenus() Implements Cydalio.Common.IStatusBar.SetStatusBarMenus
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
         ' Placeholders and cleared tooltips are set first so that names from a previous cube
         ' do not remain when the early returns below are taken.
         Me.rlblStatusServer.Text = "(Server)"

@@ -11,21 +11,21 @@ Partial Class GraphStyleSource
         Me.CboSelectedArea = New C1.Win.C1InputPanel.InputComboBox
         Me.InputGroupHeader2 = New C1.Win.C1InputPanel.InputGroupHeader
         Me.InputLabel1 = New C1.Win.C1InputPanel.InputLabel
-        Me.TBBackColor1 = New Cydalio.Win.Controls.HostTextBox
+        Me.TBBackColor1 = New HostTextBox
         Me.ButtonBackcolor1 = New C1.Win.C1InputPanel.InputButton
         Me.InputLabel2 = New C1.Win.C1InputPanel.InputLabel
-        Me.TBBackColor2 = New Cydalio.Win.Controls.HostTextBox
+        Me.TBBackColor2 = New HostTextBox
         Me.ButtonBackColor2 = New C1.Win.C1InputPanel.InputButton
         Me.InputLabel3 = New C1.Win.C1InputPanel.InputLabel
-        Me.TBForecolor = New Cydalio.Win.Controls.HostTextBox
+        Me.TBForecolor = New HostTextBox
         Me.ButtonForeColor = New C1.Win.C1InputPanel.InputButton
         Me.InputGroupHeader3 = New C1.Win.C1InputPanel.InputGroupHeader
         Me.InputLabel4 = New C1.Win.C1InputPanel.InputLabel
-        Me.TBFont = New Cydalio.Win.Controls.HostTextBox
+        Me.TBFont = New HostTextBox
         Me.ButtonFont = New C1.Win.C1InputPanel.InputButton
         Me.InputGroupHeader4 = New C1.Win.C1InputPanel.InputGroupHeader
         Me.InputLabel5 = New C1.Win.C1InputPanel.InputLabel
-        Me.TBBorderColor = New Cydalio.Win.Controls.HostTextBox
+        Me.TBBorderColor = New HostTextBox
         Me.ButtonBorderColor = New C1.Win.C1InputPanel.InputButton
         Me.InputLabel6 = New C1.Win.C1InputPanel.InputLabel
         Me.NUDBorderWidth = New C1.Win.C1InputPanel.InputNumericBox
@@ -408,21 +408,21 @@ Partial Class GraphStyleSource
     Friend WithEvents CboSelectedArea As C1.Win.C1InputPanel.InputComboBox
     Friend WithEvents InputGroupHeader2 As C1.Win.C1InputPanel.InputGroupHeader
     Friend WithEvents InputLabel1 As C1.Win.C1InputPanel.InputLabel
-    Friend WithEvents TBBackColor1 As Cydalio.Win.Controls.HostTextBox
+    Friend WithEvents TBBackColor1 As HostTextBox
     Friend WithEvents ButtonBackcolor1 As C1.Win.C1InputPanel.InputButton
     Friend WithEvents InputLabel2 As C1.Win.C1InputPanel.InputLabel
-    Friend WithEvents TBBackColor2 As Cydalio.Win.Controls.HostTextBox
+    Friend WithEvents TBBackColor2 As HostTextBox
     Friend WithEvents ButtonBackColor2 As C1.Win.C1InputPanel.InputButton
     Friend WithEvents InputLabel3 As C1.Win.C1InputPanel.InputLabel
-    Friend WithEvents TBForecolor As Cydalio.Win.Controls.HostTextBox
+    Friend WithEvents TBForecolor As HostTextBox
     Friend WithEvents ButtonForeColor As C1.Win.C1InputPanel.InputButton
     Friend WithEvents InputGroupHeader3 As C1.Win.C1InputPanel.InputGroupHeader
     Friend WithEvents InputLabel4 As C1.Win.C1InputPanel.InputLabel
-    Friend WithEvents TBFont As Cydalio.Win.Controls.HostTextBox
+    Friend WithEvents TBFont As HostTextBox
     Friend WithEvents ButtonFont As C1.Win.C1InputPanel.InputButton
     Friend WithEvents InputGroupHeader4 As C1.Win.C1InputPanel.InputGroupHeader
     Friend WithEvents InputLabel5 As C1.Win.C1InputPanel.InputLabel
-    Friend WithEvents TBBorderColor As Cydalio.Win.Controls.HostTextBox
+    Friend WithEvents TBBorderColor As HostTextBox
     Friend WithEvents ButtonBorderColor As C1.Win.C1InputPanel.InputButton
     Friend WithEvents InputLabel6 As C1.Win.C1InputPanel.InputLabel
     Friend WithEvents NUDBorderWidth As C1.Win.C1InputPanel.InputNumericBox

@@ -26,7 +26,7 @@ Partial Public Class PivotTableWindow
 
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-    Implements Cydalio.Common.IStatusBar, _
+    Implements IStatusBar, _
                Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, _
                Cydalio.Win.OLAP.IDistributionAnalysisEvents, _
                Cydalio.Win.OLAP.IPivotTableEvents, _

@@ -38,7 +38,7 @@ Imports Cydalio.Solutions
 
 Partial Public Class PivotTableWindow
 	Inherits C1.Win.C1Ribbon.C1RibbonForm
-	Implements Cydalio.Common.Win.Forms.IStatusBar, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization, Cydalio.Common.ISuperToolTip, Cydalio.Common.IImageList
+	Implements IStatusBar, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization, Cydalio.Common.ISuperToolTip, Cydalio.Common.IImageList
 
 #Region "Segmentation"
 

@@ -199,7 +199,7 @@ Partial Public Class PivotTableWindow
     ''' MyCaller.ParentForm and MyPivotTable.DataSource must not be Nothing, since both are read
     ''' before any check.
     ''' </summary>
-    Public Sub New(ByRef MyCaller As Cydalio.Common.IPowerPanel, _
+    Public Sub New(ByRef MyCaller As IPowerPanel, _
                    ByVal MyPivotTable As Cydalio.Win.OLAP.PivotTable)
         MyBase.New()
 
@@ -236,7 +236,7 @@ Partial Public Class PivotTableWindow
 
     End Sub
 
-    Public ReadOnly Property Caller() As Cydalio.Common.IPowerPanel
+    Public ReadOnly Property Caller() As IPowerPanel
         Get
             Return mvarCaller
         End Get

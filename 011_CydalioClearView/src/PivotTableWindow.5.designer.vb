@@ -1,6 +1,6 @@
 Partial Class PivotTableWindow
     Inherits C1.Win.C1Ribbon.C1RibbonForm
-    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization, Cydalio.Common.IStatusBar, Cydalio.Common.ISuperToolTip, Cydalio.Common.IImageList
+    Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization, IStatusBar, Cydalio.Common.ISuperToolTip, Cydalio.Common.IImageList
 
 
     Friend WithEvents C1Ribbon1 As C1.Win.C1Ribbon.C1Ribbon

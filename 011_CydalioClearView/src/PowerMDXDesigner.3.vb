@@ -17,7 +17,7 @@ Partial Public Class PowerMDXDesigner
 
 #Region " IDesignOlapReport Data Properties "
 
-    Public ReadOnly Property NamedSetSource() As Cydalio.Win.OLAP.DimOlapReport
+    Public ReadOnly Property NamedSetSource() As DimOlapReport
         Get
             ' Created once and kept. It is bound to the pivot table at that moment and filled to
             ' its container.
@@ -30,7 +30,7 @@ Partial Public Class PowerMDXDesigner
             Return CType(Me.mvarNamedSetSource, DimOlapReport)
         End Get
     End Property
-    Public ReadOnly Property RowData() As Cydalio.Win.OLAP.DataOlapReport
+    Public ReadOnly Property RowData() As DataOlapReport
         Get
             ' Each data panel is created on first read and the same instance is returned
             ' afterwards. The enum value fixes which area it serves.
@@ -43,7 +43,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property ColumnData() As Cydalio.Win.OLAP.DataOlapReport
+    Public ReadOnly Property ColumnData() As DataOlapReport
         Get
             If Me.mvarColumnData Is Nothing Then
                 Me.mvarColumnData = New DataOlapReport(Me, DataOlapReportEnum.ColumnData)
@@ -54,7 +54,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property FilterData() As Cydalio.Win.OLAP.DataOlapReport
+    Public ReadOnly Property FilterData() As DataOlapReport
         Get
             If Me.mvarFilterData Is Nothing Then
                 Me.mvarFilterData = New DataOlapReport(Me, DataOlapReportEnum.FilterData)
@@ -65,7 +65,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property SubcubeData() As Cydalio.Win.OLAP.DataOlapReport
+    Public ReadOnly Property SubcubeData() As DataOlapReport
         Get
             If Me.mvarSubcubeData Is Nothing Then
                 Me.mvarSubcubeData = New DataOlapReport(Me, DataOlapReportEnum.SubcubeData)
@@ -76,7 +76,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property RowFunctionsData() As Cydalio.Win.OLAP.FunctionOlapReport
+    Public ReadOnly Property RowFunctionsData() As FunctionOlapReport
         Get
             If Me.mvarRowFunctionOlapReport Is Nothing Then
                 ' LoadFunctions runs only once, right after Init, when the panel is first created.
@@ -89,7 +89,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property ColumnFunctionsData() As Cydalio.Win.OLAP.FunctionOlapReport
+    Public ReadOnly Property ColumnFunctionsData() As FunctionOlapReport
         Get
             If Me.mvarColumnFunctionOlapReport Is Nothing Then
                 Me.mvarColumnFunctionOlapReport = New FunctionOlapReport(Me, DataOlapReportEnum.ColumnData)

@@ -42,8 +42,8 @@ Partial Public Class PowerPanels
         Dim mFeaturesTimeTrailDate As Date
         Dim mDiff As TimeSpan
 
-        ' The licence ribbon shows only while the product is not activated, and the help ribbon
-        ' follows the same state.
+        ' The activation button shows only while the product is not activated, and the activation
+        ' label with the days left follows the same state.
         Me.RBActivatePowerPanel.Visible = Not IsActivated()
 
         If Me.RBActivatePowerPanel.Visible Then

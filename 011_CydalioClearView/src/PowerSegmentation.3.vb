@@ -67,7 +67,7 @@ ILocalization, ILicense, IImageList, IColorSchema
         End Get
     End Property
 
-    Public ReadOnly Property DimensionsSource As Win.OLAP.DimOlapReport
+    Public ReadOnly Property DimensionsSource As DimOlapReport
         Get
             ' Created on first access from Cube, so mvarCube must be set before this property is
             ' read. QPRSource is read only at creation.
@@ -82,7 +82,7 @@ ILocalization, ILicense, IImageList, IColorSchema
         End Get
     End Property
 
-    Public ReadOnly Property MeasureSource As Win.OLAP.DimOlapReport
+    Public ReadOnly Property MeasureSource As DimOlapReport
         Get
             ' Same lazy pattern, but it shows measures only.
             If MeasureReport Is Nothing Then
@@ -96,7 +96,7 @@ ILocalization, ILicense, IImageList, IColorSchema
         End Get
     End Property
 
-    Public ReadOnly Property NamedSetSource As Win.OLAP.DimOlapReport
+    Public ReadOnly Property NamedSetSource As DimOlapReport
         Get
             ' Same lazy pattern, but it shows named sets only.
             If NamedSetReport Is Nothing Then
