@@ -149,6 +149,12 @@ Namespace Connectors.Olap
         Public MustOverride Sub Connect(ByVal MyConnectionString As String, ByRef MyErrorInfo As Cydalio.Common.ErrorInfo.ApplicationError) Implements IServer.Connect
         Public MustOverride Sub Disconnect(Optional ByVal MyClear As Boolean = False) Implements IServer.Disconnect
         Public MustOverride ReadOnly Property IsLocalCube As Boolean
+        Public MustOverride ReadOnly Property IsConnected As Boolean
+        Public ReadOnly Property Databases As Databases
+            Get
+                Return mvarDatabases
+            End Get
+        End Property
         Public MustOverride ReadOnly Property ActiveConnectionString As String
         Public MustOverride ReadOnly Property ActiveConnection As Object
         Protected MustOverride Sub RefreshConnection()
