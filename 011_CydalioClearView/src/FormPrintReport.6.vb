@@ -35,6 +35,11 @@ End Class
 Friend Class CVRibbonButton
     Inherits C1.Win.C1Ribbon.RibbonButton
 
+    ''' <summary>
+    ''' The value the click handler acts on (the new dashboard menus' layouts).
+    ''' </summary>
+    Public Property CommandParameter As Object
+
     Public Sub New()
         MyBase.New()
     End Sub
