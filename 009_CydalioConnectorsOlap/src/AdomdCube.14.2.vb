@@ -228,11 +228,11 @@ End Property
 
             ' The cube connection string is built only on first use. After that, the stored string
             ' is reused.
-            If Me.Connection.ConnectionString = "" Then
-                Me.Connection.BuildCubeConnection()
+            If Me.Database.ConnectionString = "" Then
+                Me.Database.SetCurrentDatabaseConnectString()
 
             End If
-            myAdomdConnection.ConnectionString = Me.Connection.ConnectionString
+            myAdomdConnection.ConnectionString = Me.Database.ConnectionString
 
             myAdomdConnection.Open()
 
@@ -273,7 +273,7 @@ End Property
         End Try
         If Not (dcmd Is Nothing) Then
 
-            Dispose(dcmd)
+            dcmd.Dispose()
 
         End If
 
@@ -282,7 +282,7 @@ End Property
             If myAdomdConnection.State = ConnectionState.Open Then
 
                 myAdomdConnection.Close()
-                Dispose(myAdomdConnection)
+                myAdomdConnection.Dispose()
 
             End If
         End If

@@ -15,11 +15,11 @@ Partial Public Class AdomdCube
         Try
 
             MyConnection = New AdomdConnection
-            If Me.Server.GetConnectionString = "" Then
-                Me.Server.SetConnString()
+            If Me.Database.ConnectionString = "" Then
+                Me.Database.SetCurrentDatabaseConnectString()
             End If
 
-            MyConnection.ConnectionString = Me.Server.GetConnectionString
+            MyConnection.ConnectionString = Me.Database.ConnectionString
 
             Call MyConnection.Open()
             If MyConnection.State = 1 Then

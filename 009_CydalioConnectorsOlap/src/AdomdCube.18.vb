@@ -124,7 +124,7 @@ Partial Public Class AdomdCube
     ErrorInfo = Nothing
 
     ' Get a new connection to avoid disturbing the client connection state
-    Connection = New ADOMD.AdomdConnection(Me.Server.ConnectionString)
+    Connection = New ADOMD.AdomdConnection(Me.Database.ActiveConnection)
 
     ' The connection is opened only from Closed. Any state other than Open afterwards skips the
     ' query and returns Nothing.

@@ -149,7 +149,7 @@ Partial Public Class AdomdCube
 
         ' The row indexer throws for a column the table lacks, which would abandon the remaining
         ' rows.
-        If Not Mycube.OlapServerType = Olap.OlapServerType.Cognos Then
+        If Not Me.Server.ServerType = OlapServerType.Cognos Then
           If Not StrDsNtg(MyRow("HIERARCHY_DISPLAY_FOLDER")) = String.Empty Then
             MyHierarchy.DisplayFolder = CleanNameString(MyRow("HIERARCHY_DISPLAY_FOLDER"))
           End If
@@ -202,13 +202,13 @@ Partial Public Class AdomdCube
 
               If Not String.IsNullOrEmpty(MyDimName) Then
                 MyDim = CType(mvarDimensions(MyDimName), Dimension)
-                MyMeasureGroup.MeasureGroupDimensions.Add(MyDim)
+                MyMeasureGroup.Dimensions.Add(MyDim)
               End If
 
               ' A name that is absent from mvarDimensions leaves FactDimension untouched.
               If Not MyDim Is Nothing Then
                 If Not StrDsNtg(MyRow("DIMENSION_IS_FACT_DIMENSION")) = String.Empty Then
-                  MyDim.FactDimension = CBool(MyRow("DIMENSION_IS_FACT_DIMENSION"))
+                  MyDim.IsFact = CBool(MyRow("DIMENSION_IS_FACT_DIMENSION"))
                 End If
               End If
             Next

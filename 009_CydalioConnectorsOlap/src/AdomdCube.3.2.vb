@@ -48,7 +48,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                         If Len(MyAdomdMember2.DisplayFolder) > 0 Then
                             MyHierarchy = New Connectors.Olap.Hierarchy(MyDimension, MyAdomdMember2.DisplayFolder, MyAdomdMember2.UniqueName)
                         Else
-                            MyHierarchy = New Connectors.Olap.Hierarchy(MyDimension, AdomdType, MyAdomdMember2.UniqueName)
+                            MyHierarchy = New Connectors.Olap.Hierarchy(MyDimension, MyAdomdMember2.Name, MyAdomdMember2.UniqueName)
                         End If
 
                         MyHierarchy.Name = MyAdomdMember2.Name
@@ -126,7 +126,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                                             End If
                                         ' These two properties also match without setting
                                         ' anything on MyHierarchy.
-                                        Case HierarchyPropertyEnum.HIERARCHY_IS_VISIBLE.ToString
+                                        Case HierarchyPropertyEnum.HIEARARCHY_IS_VISIBLE.ToString
                                         Case HierarchyPropertyEnum.HIERARCHY_ORIGIN.ToString
                                         Case HierarchyPropertyEnum.HIERARCHY_DISPLAY_FOLDER.ToString
                                             If Not IsDBNull(MyAdomdMember2.Properties("HIERARCHY_DISPLAY_FOLDER").Value) Then

@@ -18,7 +18,7 @@ Partial Public Class AdomdCube
     ''' </summary>
     Friend Sub ExtractMeasures(ByRef MyLevel As Level)
 
-        If Me.InternalCubeDef Is Nothing Then Exit Sub
+        If Me.ServerCube Is Nothing Then Exit Sub
 
         Dim MyCubeDef As CubeDef
         Dim MyMeasureGroup As MeasureGroup
@@ -27,7 +27,7 @@ Partial Public Class AdomdCube
 
         Try
 
-            MyCubeDef = CType(Me.InternalCubeDef, CubeDef)
+            MyCubeDef = CType(Me.ServerCube, CubeDef)
 
             If MyCubeDef Is Nothing Then Exit Sub
             If MyCubeDef.Measures Is Nothing Then Exit Sub
@@ -39,32 +39,32 @@ Partial Public Class AdomdCube
 
             For Each MyMeasure In MyCubeDef.Measures
 
-                NewMeasure = New Measure(MyMeasureGroup, MeasureScopeEnum.Cube)
+                NewMeasure = New Measure(MyMeasureGroup, MeasureScopeEnum.Server)
                 NewMeasure.Name = MyMeasure.Name
                 NewMeasure.UniqueName = MyMeasure.UniqueName
                 NewMeasure.Caption = MyMeasure.Caption
                 ' Every measure gets an IsDefaultMember entry; it is added again as True when its
                 ' unique name equals the dimension's default member.
-                NewMeasure.Attributes.Add("IsDefaultMember", GetType(Boolean), False)
+                NewMeasure.OlapProperties.SetProperty("IsDefaultMember", GetType(Boolean), False)
 
-                If NewMeasure.UniqueName.Equals(MyLevel.Dimension.DefaultMember) Then
-                    NewMeasure.Attributes.Add("IsDefaultMember", GetType(Boolean), True)
+                If NewMeasure.UniqueName.Equals(MyLevel.Dimension.DefaultHierarchy.DefaultMember) Then
+                    NewMeasure.OlapProperties.SetProperty("IsDefaultMember", GetType(Boolean), True)
                 End If
 
                 If Not String.IsNullOrEmpty(MyMeasure.Expression) Then
-                    NewMeasure.Attributes.Add("Expression", GetType(String), MyMeasure.Expression)
+                    NewMeasure.OlapProperties.SetProperty("Expression", GetType(String), MyMeasure.Expression)
                 End If
 
                 ' For Essbase servers the DisplayFolder member is skipped here, but a
                 ' MEASURE_DISPLAY_FOLDER property read below can still set it.
                 If Not (Me.Server.ServerType = OlapServerType.Essbase OrElse _
                     String.IsNullOrEmpty(MyMeasure.DisplayFolder)) Then
-                    NewMeasure.Attributes.Add("DisplayFolder", GetType(String), MyMeasure.DisplayFolder)
+                    NewMeasure.OlapProperties.SetProperty("DisplayFolder", GetType(String), MyMeasure.DisplayFolder)
                 End If
 
                 ' "(none)" is the default group; a MEASURE_GROUP_NAME or MEASUREGROUP_NAME
                 ' property below replaces it when its value is not Nothing.
-                NewMeasure.Attributes.Add("GroupName", GetType(String), "(none)")
+                NewMeasure.OlapProperties.SetProperty("GroupName", GetType(String), "(none)")
 
                 ' Only the first default measure is kept, and a value left from an earlier call is
                 ' never replaced.
@@ -88,28 +88,28 @@ Partial Public Class AdomdCube
                                 Case "MEASURE_GROUP_NAME"
 
                                     If Not MyMeasure.Properties.Item("MEASURE_GROUP_NAME").Value Is Nothing Then
-                                        NewMeasure.Attributes.Add("GroupName", GetType(String), _
+                                        NewMeasure.OlapProperties.SetProperty("GroupName", GetType(String), _
                                             CStr(MyMeasure.Properties.Item("MEASURE_GROUP_NAME").Value))
                                     End If
 
                                 Case "MEASUREGROUP_NAME"
 
                                     If Not MyMeasure.Properties.Item("MEASUREGROUP_NAME").Value Is Nothing Then
-                                        NewMeasure.Attributes.Add("GroupName", GetType(String), _
+                                        NewMeasure.OlapProperties.SetProperty("GroupName", GetType(String), _
                                             CStr(MyMeasure.Properties.Item("MEASUREGROUP_NAME").Value))
                                     End If
 
                                 Case "MEASURE_DISPLAY_FOLDER"
 
                                     If Not MyMeasure.Properties.Item("MEASURE_DISPLAY_FOLDER").Value Is Nothing Then
-                                        NewMeasure.Attributes.Add("DisplayFolder", GetType(String), _
+                                        NewMeasure.OlapProperties.SetProperty("DisplayFolder", GetType(String), _
                                             CStr(MyMeasure.Properties.Item("MEASURE_DISPLAY_FOLDER").Value))
                                     End If
 
                                 Case "DEFAULT_FORMAT_STRING"
 
                                     If Not MyMeasure.Properties.Item("DEFAULT_FORMAT_STRING").Value Is Nothing Then
-                                        NewMeasure.Attributes.Add("FormatString", GetType(String), _
+                                        NewMeasure.OlapProperties.SetProperty("FormatString", GetType(String), _
                                             CStr(MyMeasure.Properties.Item("DEFAULT_FORMAT_STRING").Value))
                                     End If
 
@@ -133,7 +133,7 @@ Partial Public Class AdomdCube
 
                     NewMeasureGroup = New MeasureGroup(MyLevel, MeasureGroupEnum.Standard)
                     NewMeasureGroup.Name = NewMeasure.GroupName
-                    NewMeasureGroup.UniqueName = Me.FullName + ".[" + NewMeasureGroup.Name + "]"
+                    NewMeasureGroup.UniqueName = Me.UniqueName + ".[" + NewMeasureGroup.Name + "]"
 
                     MyLevel.UserMeasureGroups.Add(NewMeasureGroup)
 
@@ -192,7 +192,7 @@ Partial Public Class AdomdCube
         Dim MyPivotMemberProperty As PivotMemberProperty
         Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim MyAxisPosition As Position
-        Dim MyProperty As MemberProperty
+        Dim MyProperty As Microsoft.AnalysisServices.AdomdClient.MemberProperty
 
         Dim MyValue As String
 
@@ -262,7 +262,7 @@ Partial Public Class AdomdCube
         MyError = Nothing
 
         MyAdomdConnection = New Microsoft.AnalysisServices.AdomdClient.AdomdConnection( _
-            CType(Me.ParentConnection.InternalConnection, Microsoft.AnalysisServices.AdomdClient.AdomdConnection))
+            CType(Me.Database.ActiveConnection, Microsoft.AnalysisServices.AdomdClient.AdomdConnection))
 
         ' Open is outside the Try, so a failure to connect reaches the caller; a connection left
         ' in any state other than Open ends the call with no properties.
@@ -296,7 +296,7 @@ Partial Public Class AdomdCube
                             MyPivotMemberProperty.UniqueName = MyProperty.UniqueName
                             MyPivotMemberProperty.Value = MyProperty.Value
 
-                            MyPivotMember.Properties.Add(MyPivotMemberProperty)
+                            MyPivotMember.PivotMemberProperties.Add(MyPivotMemberProperty)
 
                         Next
 

@@ -25,7 +25,7 @@ Partial Public Class AdomdCube
             mycubes = New Cubes(myDatabase)
             For i As Integer = 0 To MyBase.Database.Cubes.Count - 1
                 mycube = MyBase.Database.Cubes(i)
-                If mycube.BaseCube Is Me Then
+                If mycube.ParentCube Is Me Then
                     mycubes.Add(mycube)
                 End If
             Next

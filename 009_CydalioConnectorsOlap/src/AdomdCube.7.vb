@@ -20,11 +20,11 @@ Partial Public Class AdomdCube
 
         ' The default member set here can be replaced later by a non-null DEFAULT_MEMBER property,
         ' because the property loop runs after these calls.
-        MyHierarchy.SetAdomdHierarchy(myAdomdHierarchy)
-        MyHierarchy.SetDescription(myAdomdHierarchy.Description)
-        MyHierarchy.SetUniqueName(myAdomdHierarchy.UniqueName)
-        MyHierarchy.SetHierarchyName(myAdomdHierarchy.Name)
-        MyHierarchy.SetDefaultMember(myAdomdHierarchy.DefaultMember)
+        MyHierarchy.ServerHierarchy = myAdomdHierarchy
+        MyHierarchy.Description = myAdomdHierarchy.Description
+        MyHierarchy.UniqueName = myAdomdHierarchy.UniqueName
+        MyHierarchy.Name = myAdomdHierarchy.Name
+        MyHierarchy.DefaultMember = myAdomdHierarchy.DefaultMember
 
         ' A missing or empty property collection skips the loop, so only the plain fields above
         ' are copied.
@@ -42,29 +42,29 @@ Partial Public Class AdomdCube
                         ' had for that field.
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("HIERARCHY_CAPTION").Value)
                         If blnOk Then
-                            MyHierarchy.SetCaption(CStr(myAdomdHierarchy.Properties("HIERARCHY_CAPTION").Value))
+                            MyHierarchy.Caption = CStr(myAdomdHierarchy.Properties("HIERARCHY_CAPTION").Value)
                         End If
                     Case HierarchyPropertyEnum.DIMENSION_TYPE.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("DIMENSION_TYPE").Value)
                         If blnOk Then
                             ' The raw integer is cast straight to DimensionTypeEnum without
                             ' checking that it names a defined member.
-                            MyHierarchy.SetDimensionType(CType(CInt(myAdomdHierarchy.Properties("DIMENSION_TYPE").Value), DimensionTypeEnum))
+                            MyHierarchy.DimensionType = CType(CInt(myAdomdHierarchy.Properties("DIMENSION_TYPE").Value), DimensionTypeEnum)
                         End If
                     Case HierarchyPropertyEnum.HIERARCHY_CARDINALITY.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("HIERARCHY_CARDINALITY").Value)
                         If blnOk Then
-                            MyHierarchy.SetCardinality(CInt(myAdomdHierarchy.Properties("HIERARCHY_CARDINALITY").Value))
+                            MyHierarchy.Cardinality = CInt(myAdomdHierarchy.Properties("HIERARCHY_CARDINALITY").Value)
                         End If
                     Case HierarchyPropertyEnum.DEFAULT_MEMBER.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("DEFAULT_MEMBER").Value)
                         If blnOk Then
-                            MyHierarchy.SetDefaultMember(CStr(myAdomdHierarchy.Properties("DEFAULT_MEMBER").Value))
+                            MyHierarchy.DefaultMember = CStr(myAdomdHierarchy.Properties("DEFAULT_MEMBER").Value)
                         End If
                     Case HierarchyPropertyEnum.ALL_MEMBER.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("ALL_MEMBER").Value)
                         If blnOk Then
-                            MyHierarchy.SetAllMember(CStr(myAdomdHierarchy.Properties("ALL_MEMBER").Value))
+                            MyHierarchy.AllMember = CStr(myAdomdHierarchy.Properties("ALL_MEMBER").Value)
                         End If
                     ' DESCRIPTION is matched but ignored, because the description is already taken
                     ' from the Description field above.
@@ -72,41 +72,41 @@ Partial Public Class AdomdCube
                     Case HierarchyPropertyEnum.STRUCTURE.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("STRUCTURE").Value)
                         If blnOk Then
-                            MyHierarchy.SetStructure(CInt(myAdomdHierarchy.Properties("STRUCTURE").Value))
+                            MyHierarchy.[Structure] = CInt(myAdomdHierarchy.Properties("STRUCTURE").Value)
                         End If
                     Case HierarchyPropertyEnum.IS_VIRTUAL.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("IS_VIRTUAL").Value)
                         If blnOk Then
-                            MyHierarchy.SetIsVirtual(CBool(myAdomdHierarchy.Properties("IS_VIRTUAL").Value))
+                            MyHierarchy.IsVirtual = CBool(myAdomdHierarchy.Properties("IS_VIRTUAL").Value)
                         End If
                     Case HierarchyPropertyEnum.IS_READWRITE.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("IS_READWRITE").Value)
                         If blnOk Then
-                            MyHierarchy.SetIsReadWrite(CBool(myAdomdHierarchy.Properties("IS_READWRITE").Value))
+                            MyHierarchy.IsReadWrite = CBool(myAdomdHierarchy.Properties("IS_READWRITE").Value)
                         End If
                     Case HierarchyPropertyEnum.DIMENSION_IS_VISIBLE.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("DIMENSION_IS_VISIBLE").Value)
                         If blnOk Then
-                            MyHierarchy.SetDimensionIsVisible(CBool(myAdomdHierarchy.Properties("DIMENSION_IS_VISIBLE").Value))
+                            MyHierarchy.DimensionIsVisible = CBool(myAdomdHierarchy.Properties("DIMENSION_IS_VISIBLE").Value)
                         End If
                     Case HierarchyPropertyEnum.HIERARCHY_ORDINAL.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("HIERARCHY_ORDINAL").Value)
                         If blnOk Then
-                            MyHierarchy.SetOrdinal(CInt(myAdomdHierarchy.Properties("HIERARCHY_ORDINAL").Value))
+                            MyHierarchy.Ordinal = CInt(myAdomdHierarchy.Properties("HIERARCHY_ORDINAL").Value)
                         End If
                     Case HierarchyPropertyEnum.DIMENSION_IS_SHARED.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("DIMENSION_IS_SHARED").Value)
                         If blnOk Then
-                            MyHierarchy.SetDimensionIsShared(CBool(myAdomdHierarchy.Properties("DIMENSION_IS_SHARED").Value))
+                            MyHierarchy.DimensionIsShared = CBool(myAdomdHierarchy.Properties("DIMENSION_IS_SHARED").Value)
                         End If
                     ' HIERARCHY_IS_VISIBLE and HIERARCHY_ORIGIN are matched and deliberately left
                     ' unused.
-                    Case HierarchyPropertyEnum.HIERARCHY_IS_VISIBLE.ToString
+                    Case HierarchyPropertyEnum.HIEARARCHY_IS_VISIBLE.ToString
                     Case HierarchyPropertyEnum.HIERARCHY_ORIGIN.ToString
                     Case HierarchyPropertyEnum.HIERARCHY_DISPLAY_FOLDER.ToString
                         blnOk = Not IsDBNull(myAdomdHierarchy.Properties("HIERARCHY_DISPLAY_FOLDER").Value)
                         If blnOk Then
-                            MyHierarchy.SetDisplayFolder(CStr(myAdomdHierarchy.Properties("HIERARCHY_DISPLAY_FOLDER").Value))
+                            MyHierarchy.DisplayFolder = CStr(myAdomdHierarchy.Properties("HIERARCHY_DISPLAY_FOLDER").Value)
                         End If
                 End Select
             Loop
@@ -154,18 +154,18 @@ Partial Public Class AdomdCube
         Dim myAdomdLevelPropertyEnumerator As Microsoft.AnalysisServices.AdomdClient.LevelPropertyCollection.Enumerator
         Dim blnOk As Boolean
 
-        Call MyLevelType.SetAdomdLevel(myAdomdLevel)
-        Call MyLevelType.SetDescription(myAdomdLevel.Description)
-        Call MyLevelType.SetLevelName(myAdomdLevel.Name)
-        Call MyLevelType.SetUniqueName(myAdomdLevel.UniqueName)
-        Call MyLevelType.SetCaption(myAdomdLevel.Caption)
+        MyLevelType.ServerLevel = myAdomdLevel
+        MyLevelType.Description = myAdomdLevel.Description
+        MyLevelType.Name = myAdomdLevel.Name
+        MyLevelType.UniqueName = myAdomdLevel.UniqueName
+        MyLevelType.Caption = myAdomdLevel.Caption
 
         ' Depth is the server LevelNumber, so the top level gives 0 and its child gives 1.
-        Call MyLevelType.AdomdLevelProperties.Add("Depth", GetType(Integer), CType(myAdomdLevel.LevelNumber, Int32))
-        Call MyLevelType.AdomdLevelProperties.Add("LevelType", GetType(Integer), CType(myAdomdLevel.LevelType, Int32))
-        Call MyLevelType.AdomdLevelProperties.Add("MemberCount", GetType(Integer), myAdomdLevel.MemberCount)
+        MyLevelType.OlapProperties.SetProperty("Depth", GetType(Integer), CType(myAdomdLevel.LevelNumber, Int32))
+        MyLevelType.OlapProperties.SetProperty("LevelType", GetType(Integer), CType(myAdomdLevel.LevelType, Int32))
+        MyLevelType.OlapProperties.SetProperty("MemberCount", GetType(Integer), myAdomdLevel.MemberCount)
         ' SubType holds the same LevelType value as the entry above.
-        Call MyLevelType.AdomdLevelProperties.Add("SubType", GetType(Integer), CType(myAdomdLevel.LevelType, Int32))
+        MyLevelType.OlapProperties.SetProperty("SubType", GetType(Integer), CType(myAdomdLevel.LevelType, Int32))
 
         ' A new collection is built on every call, and it is stored even when the server lists no
         ' level properties.
@@ -177,14 +177,14 @@ Partial Public Class AdomdCube
                 MyLevelProperty = myAdomdLevelPropertyEnumerator.Current
                 ' Each copied property is parented to this model level.
                 MyLevelPropertyType = New LevelProperty(MyLevelType)
-                Call MyLevelPropertyType.SetLevelName(MyLevelProperty.Name)
-                Call MyLevelPropertyType.SetCaption(MyLevelProperty.Caption)
-                Call MyLevelPropertyType.SetUniqueName(MyLevelProperty.UniqueName)
+                MyLevelPropertyType.Name = MyLevelProperty.Name
+                MyLevelPropertyType.Caption = MyLevelProperty.Caption
+                MyLevelPropertyType.UniqueName = MyLevelProperty.UniqueName
                 Call MyLevelProperties.Add(MyLevelPropertyType)
             Loop
         End If
 
-        Call MyLevelType.AdomdLevelProperties.Add("LevelProperties", GetType(LevelProperties), MyLevelProperties)
+        MyLevelType.OlapProperties.SetProperty("LevelProperties", GetType(LevelProperties), MyLevelProperties)
 
     End Sub
 End Class

@@ -45,7 +45,7 @@ Partial Public Class AdomdCube
             Else
                 sTempName = ""
             End If
-            pRet.ParentFolder = sTempName
+            pRet.ParentPath = sTempName
         End If
 
         If Not String.IsNullOrEmpty(pRet.DisplayFolder) Then

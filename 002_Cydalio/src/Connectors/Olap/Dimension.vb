@@ -775,6 +775,9 @@ Namespace Connectors.Olap
         ''' <summary>
         ''' Returns the stored object as it is, or Nothing when absent.
         ''' </summary>
+        Public Property IsTime As Boolean
+        Public Property IsDirty As Boolean
+        Public Property Selected As Boolean
         Public Property LastProcessed As Date
         Public Property ServerDimension() As Object
             Get

@@ -10,6 +10,8 @@ Namespace Connectors.Olap
     ''' </summary>
     ''' <remarks></remarks>
     Public Enum OlapServerType
+        Cognos = -4
+        Essbase = -3
         None = -2
         msSqlServer = -1
         ''' <summary>
