@@ -46,7 +46,7 @@ Partial Public Class AdomdCube
                     ' in brackets; level "[Product].[Category]" with "Color" gives
                     ' "[Product].[Category].[Color]", which must match the server's property
                     ' unique name exactly.
-                    myAdomdCaptions(myCaptionIndex) &= MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(myCaptionIndex).ExternalName & "]"
+                    myAdomdCaptions(myCaptionIndex) &= MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(myCaptionIndex).Name & "]"
                 Next
                 ReDim myAdomdFilters(0)
                 myAdomdFilters(0) = New AdomdClient.MemberFilter("UniqueName", "[")
@@ -83,7 +83,7 @@ Partial Public Class AdomdCube
                         myAdomdCaption = ""
                         myAdomdCaption = myAdomdCaption & MyLevel.UniqueName & "."
                         myAdomdCaption = myAdomdCaption & "["
-                        myAdomdCaption = myAdomdCaption & MyLevel.LevelProperties(myCounter).ExternalName
+                        myAdomdCaption = myAdomdCaption & MyLevel.LevelProperties(myCounter).Name
                         myAdomdCaption = myAdomdCaption & "]"
                         myProperty.UniqueName = myAdomdCaption
 
@@ -166,7 +166,7 @@ Partial Public Class AdomdCube
                             ' Only server properties whose unique name the level declares are
                             ' copied; here the caption keeps the server's raw name, brackets
                             ' included.
-                            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.GetByUniqueName(myAdomdProperty.UniqueName) IsNot Nothing Then
+                            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.ItemByUniqueName(myAdomdProperty.UniqueName) IsNot Nothing Then
                                 myProperty = New MemberProperty(myMember)
                                 myProperty.Caption = myAdomdProperty.Name
                                 myProperty.UniqueName = myAdomdProperty.UniqueName

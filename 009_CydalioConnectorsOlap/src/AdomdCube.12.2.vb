@@ -29,7 +29,7 @@ Partial Public Class AdomdCube
         MyCmd = String.Empty
         ' The same MyMeasure string is used in the WITH clause and in the SELECT on axis 0, so
         ' the two must stay identical. Its name comes from CreateUniqueName.
-        MyMeasure = "[Measures].[" & CreateUniqueName(False, True) & "]|"
+        MyMeasure = "[Measures].[" & Cydalio.Common.Strings.GuidHelper.GetGUID(False, True) & "]|"
         ' Each fragment ends with "|" before FormatMdx is applied. Fragments built at 44 and
         ' 46 have no "|" and run straight into the next token.
         MyCmd &= "WITH|"
@@ -79,7 +79,7 @@ Partial Public Class AdomdCube
         MyCmd &= "ON AXIS(1)|"
         MyCmd &= "FROM|"
         MyCmd = MyCmd & "[" & Me.Name & "]"
-        MyCmd = FormatMdx(MyCmd)
+        MyCmd = Common.Constants.CommonRoutines.OptimizeMdxCommand(MyCmd)
 
         MyMembers = New Members
         MyError = Nothing
@@ -122,7 +122,7 @@ Partial Public Class AdomdCube
                                                             ' Only properties defined on the child level are
                                                             ' copied. Any other property the server returns is
                                                             ' skipped.
-                                                            If MyParentMember.Level.Next.LevelProperties.GetByName(ActMemberProperty.Name) IsNot Nothing Then
+                                                            If MyParentMember.Level.Next.LevelProperties.Item(ActMemberProperty.Name) IsNot Nothing Then
                                                                 ActProperty = New MemberProperty(MyNewMember)
                                                                 ActProperty.UniqueName = ActMemberProperty.UniqueName
                                                                 ActProperty.Name = ActMemberProperty.Name
@@ -175,7 +175,7 @@ Partial Public Class AdomdCube
         If String.IsNullOrEmpty(MyMdx) Then
             Return MyMembers
         End If
-        MyCmd = FormatMdx(MyMdx)
+        MyCmd = Common.Constants.CommonRoutines.OptimizeMdxCommand(MyMdx)
 
         ' Any exception ends processing silently. The members added up to that point are
         ' returned.

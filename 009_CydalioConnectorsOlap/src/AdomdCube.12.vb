@@ -78,13 +78,13 @@ Partial Public Class AdomdCube
 
                 End If
 
-                If MyStartLevel.GetAdomdLevel Is Nothing Then
+                If MyStartLevel.ServerLevel Is Nothing Then
 
                     Exit Try
 
                 End If
 
-                mAdomdLevel = MyStartLevel.GetAdomdLevel
+                mAdomdLevel = MyStartLevel.ServerLevel
 
                 ' A level with no members returns the empty result without querying.
                 If mAdomdLevel.MemberCount <= 0 Then
@@ -94,7 +94,7 @@ Partial Public Class AdomdCube
                 End If
 
                 ' Choose a filter
-                If mSearchCondition.OperatorType = SearchOperatorTypeEnum.NoSet Then
+                If mSearchCondition.OperatorType = SearchOperatorTypeEnum.OperatorNone Then
 
                     ' Only reached when SearchOperator is NoSet. Any other operator leaves the
                     ' result empty for a single condition.
@@ -108,9 +108,9 @@ Partial Public Class AdomdCube
                             mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                 mAdomdLevel, _
                                                                 mSearchCondition.PropertyName, _
-                                                                mSearchCondition.PropertyValue, _
+                                                                mSearchCondition.SearchValue, _
                                                                 CType(1, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                mSearchCondition.AmountofMembers, _
+                                                                mSearchCondition.MaxCount, _
                                                                 MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.last
@@ -118,9 +118,9 @@ Partial Public Class AdomdCube
                             mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                 mAdomdLevel, _
                                                                 mSearchCondition.PropertyName, _
-                                                                mSearchCondition.PropertyValue, _
+                                                                mSearchCondition.SearchValue, _
                                                                 CType(2, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                mSearchCondition.AmountofMembers, _
+                                                                mSearchCondition.MaxCount, _
                                                                 MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.greaterthan
@@ -128,9 +128,9 @@ Partial Public Class AdomdCube
                             mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                 mAdomdLevel, _
                                                                 mSearchCondition.PropertyName, _
-                                                                mSearchCondition.PropertyValue, _
+                                                                mSearchCondition.SearchValue, _
                                                                 CType(3, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                mSearchCondition.AmountofMembers, _
+                                                                mSearchCondition.MaxCount, _
                                                                 MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.equalto
@@ -138,22 +138,22 @@ Partial Public Class AdomdCube
                             mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                 mAdomdLevel, _
                                                                 mSearchCondition.PropertyName, _
-                                                                mSearchCondition.PropertyValue, _
+                                                                mSearchCondition.SearchValue, _
                                                                 CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                mSearchCondition.AmountofMembers, _
+                                                                mSearchCondition.MaxCount, _
                                                                 MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.atlevel
 
                             ' Takes members from index 0 up to AmountofMembers. PropertyName
                             ' and PropertyValue play no part here.
-                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, 0, mSearchCondition.AmountofMembers, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, 0, mSearchCondition.MaxCount, MyInludeMemberProperties)
 
                         Case SearchConditionTypeEnum.afterlevel
 
                             ' Same tail computation as the multi-condition branch. For
                             ' MemberCount 40 and AmountofMembers 5 the start is 35.
-                            Dim mAfterlevel As Long = mAdomdLevel.MemberCount - mSearchCondition.AmountofMembers
+                            Dim mAfterlevel As Long = mAdomdLevel.MemberCount - mSearchCondition.MaxCount
 
                             If mAfterlevel < 0 Then
 
@@ -161,7 +161,7 @@ Partial Public Class AdomdCube
 
                             End If
 
-                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, mAfterlevel, mSearchCondition.AmountofMembers, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, mAfterlevel, mSearchCondition.MaxCount, MyInludeMemberProperties)
 
                     End Select
 
@@ -185,13 +185,13 @@ Partial Public Class AdomdCube
 
                 End If
 
-                If MyStartLevel.GetAdomdLevel Is Nothing Then
+                If MyStartLevel.ServerLevel Is Nothing Then
 
                     Exit Try
 
                 End If
 
-                mAdomdLevel = MyStartLevel.GetAdomdLevel
+                mAdomdLevel = MyStartLevel.ServerLevel
 
                 If mAdomdLevel.MemberCount <= 0 Then
 
@@ -216,9 +216,9 @@ Partial Public Class AdomdCube
                                 mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                     mAdomdLevel, _
                                                                     mSearchCondition.PropertyName, _
-                                                                    mSearchCondition.PropertyValue, _
+                                                                    mSearchCondition.SearchValue, _
                                                                     CType(1, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                    mSearchCondition.AmountofMembers, _
+                                                                    mSearchCondition.MaxCount, _
                                                                     MyInludeMemberProperties)
 
                             Else
@@ -226,9 +226,9 @@ Partial Public Class AdomdCube
                                 mFirstMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                       mAdomdLevel, _
                                                                       mSearchCondition.PropertyName, _
-                                                                      mSearchCondition.PropertyValue, _
+                                                                      mSearchCondition.SearchValue, _
                                                                       CType(1, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                      mSearchCondition.AmountofMembers, _
+                                                                      mSearchCondition.MaxCount, _
                                                                       MyInludeMemberProperties)
 
                                 mDimMembers.Add(mFirstMembers)
@@ -243,9 +243,9 @@ Partial Public Class AdomdCube
                                 mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                     mAdomdLevel, _
                                                                     mSearchCondition.PropertyName, _
-                                                                    mSearchCondition.PropertyValue, _
+                                                                    mSearchCondition.SearchValue, _
                                                                     CType(2, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                    mSearchCondition.AmountofMembers, _
+                                                                    mSearchCondition.MaxCount, _
                                                                     MyInludeMemberProperties)
 
                             Else
@@ -253,9 +253,9 @@ Partial Public Class AdomdCube
                                 mLastMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                      mAdomdLevel, _
                                                                      mSearchCondition.PropertyName, _
-                                                                     mSearchCondition.PropertyValue, _
+                                                                     mSearchCondition.SearchValue, _
                                                                      CType(2, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                     mSearchCondition.AmountofMembers, _
+                                                                     mSearchCondition.MaxCount, _
                                                                      MyInludeMemberProperties)
 
                                 mDimMembers.Add(mLastMembers)
@@ -270,9 +270,9 @@ Partial Public Class AdomdCube
                                 mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                     mAdomdLevel, _
                                                                     mSearchCondition.PropertyName, _
-                                                                    mSearchCondition.PropertyValue, _
+                                                                    mSearchCondition.SearchValue, _
                                                                     CType(3, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                    mSearchCondition.AmountofMembers, _
+                                                                    mSearchCondition.MaxCount, _
                                                                     MyInludeMemberProperties)
 
                             Else
@@ -280,9 +280,9 @@ Partial Public Class AdomdCube
                                 mGreaterThanMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                             mAdomdLevel, _
                                                                             mSearchCondition.PropertyName, _
-                                                                            mSearchCondition.PropertyValue, _
+                                                                            mSearchCondition.SearchValue, _
                                                                             CType(3, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                            mSearchCondition.AmountofMembers, _
+                                                                            mSearchCondition.MaxCount, _
                                                                             MyInludeMemberProperties)
 
                                 mDimMembers.Add(mGreaterThanMembers)
@@ -297,9 +297,9 @@ Partial Public Class AdomdCube
                                 mDimMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                     mAdomdLevel, _
                                                                     mSearchCondition.PropertyName, _
-                                                                    mSearchCondition.PropertyValue, _
+                                                                    mSearchCondition.SearchValue, _
                                                                     CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                    mSearchCondition.AmountofMembers, _
+                                                                    mSearchCondition.MaxCount, _
                                                                     MyInludeMemberProperties)
 
                             Else
@@ -307,9 +307,9 @@ Partial Public Class AdomdCube
                                 mEqualToMembers = Me.GetMembersByFilter(MyStartLevel, _
                                                                         mAdomdLevel, _
                                                                         mSearchCondition.PropertyName, _
-                                                                        mSearchCondition.PropertyValue, _
+                                                                        mSearchCondition.SearchValue, _
                                                                         CType(4, Microsoft.AnalysisServices.AdomdClient.MemberFilterType), _
-                                                                        mSearchCondition.AmountofMembers, _
+                                                                        mSearchCondition.MaxCount, _
                                                                         MyInludeMemberProperties)
 
                                 mDimMembers.Add(mEqualToMembers)
@@ -320,7 +320,7 @@ Partial Public Class AdomdCube
                         ' loop are dropped, and later conditions are never looked at.
                         Case SearchConditionTypeEnum.atlevel
 
-                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, 0, mSearchCondition.AmountofMembers, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, 0, mSearchCondition.MaxCount, MyInludeMemberProperties)
 
                         ' Also returns at once, discarding results of earlier conditions, so
                         ' its position in the list decides the outcome.
@@ -330,7 +330,7 @@ Partial Public Class AdomdCube
                             ' AmountofMembers members. With 100 members and 10 requested it
                             ' starts at 90. With 150 requested it would be -50, so it is
                             ' clamped to 0 and the whole level is asked for.
-                            Dim mAfterlevel As Long = mAdomdLevel.MemberCount - mSearchCondition.AmountofMembers
+                            Dim mAfterlevel As Long = mAdomdLevel.MemberCount - mSearchCondition.MaxCount
 
                             If mAfterlevel < 0 Then
 
@@ -338,7 +338,7 @@ Partial Public Class AdomdCube
 
                             End If
 
-                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, mAfterlevel, mSearchCondition.AmountofMembers, MyInludeMemberProperties)
+                            Return Me.GetAdomdMembers(MyStartLevel, mAdomdLevel, mAfterlevel, mSearchCondition.MaxCount, MyInludeMemberProperties)
 
                     End Select
 

@@ -36,7 +36,7 @@ Partial Public Class AdomdCube
         Try
 
             '---- ReConnect.
-            Me.MyDatabase.ReConnect(VevErrorInfo, True)
+            Me.Database.ReConnect(VevErrorInfo, True)
 
             If MySearchConditions.Count = 1 Then
                 Dim VevAdomdParentMember As Microsoft.AnalysisServices.AdomdClient.Member = Nothing
@@ -84,16 +84,16 @@ Partial Public Class AdomdCube
                             Case SearchConditionTypeEnum.NotLike
                                 VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.NotContains, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
-                            Case SearchConditionTypeEnum.StartWith
+                            Case SearchConditionTypeEnum.StartsWith
                                 VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
-                            Case SearchConditionTypeEnum.Eend_With
+                            Case SearchConditionTypeEnum.EndsWith
                                 VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
-                            Case SearchConditionTypeEnum.First_children
+                            Case SearchConditionTypeEnum.First
                                 Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
-                            Case SearchConditionTypeEnum.Last_children
+                            Case SearchConditionTypeEnum.Last
                                 ' Same offset rule as the multi-condition branch. 10 children
                                 ' and N = 3 give offset 7. A negative result becomes 0, so an
                                 ' N above the child count reads from the first child.
@@ -160,7 +160,7 @@ Partial Public Class AdomdCube
                                 VevMembers.AddRange(VevMembersForNotEqual)
                             End If
 
-                        Case SearchConditionTypeEnum.StartWith
+                        Case SearchConditionTypeEnum.StartsWith
                             If VevMembers.Count = 0 Then
                                 VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.BeginsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
@@ -168,7 +168,7 @@ Partial Public Class AdomdCube
                                 VevMembers.AddRange(VevMembersForLess)
                             End If
 
-                        Case SearchConditionTypeEnum.Eend_With
+                        Case SearchConditionTypeEnum.EndsWith
                             If VevMembers.Count = 0 Then
                                 VevMembers = Me.GetMembersByFilter(MyStartMember, VevAdomdParentMember, VevlSearchCondition.PropertyName, VevlSearchCondition.SearchValue, Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
                             Else
@@ -179,10 +179,10 @@ Partial Public Class AdomdCube
                         ' First or last N returns at once. Members gathered by earlier
                         ' conditions are dropped, and conditions after this one are not
                         ' applied.
-                        Case SearchConditionTypeEnum.First_children
+                        Case SearchConditionTypeEnum.First
                             Return Me.GetAdomdMembers(MyStartMember, VevAdomdParentMember, 0, VevlSearchCondition.SearchValue, MyInludeMemberProperties)
 
-                        Case SearchConditionTypeEnum.Last_children
+                        Case SearchConditionTypeEnum.Last
                             ' The last N children start at ChildCount minus N, with a floor of
                             ' zero. Example: 10 children and N = 3 give offset 7, so children
                             ' 7 to 9 are read. N = 15 gives offset 0 and still asks for 15.
@@ -198,7 +198,7 @@ Partial Public Class AdomdCube
 
             End If
 
-            Me.MyDatabase.Disconnect()
+            Me.Database.Disconnect()
 
         Catch ex As Exception
             Dim VevException As Exception = ex

@@ -34,14 +34,14 @@ Partial Public Class AdomdCube
                 Select Case True
                     ' If the first condition's Value is Nothing, GetType raises a
                     ' NullReferenceException here.
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Hierarchy)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Hierarchy)
                         Return mvarMembers
 
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Level)
-                        Return GetMembersByFilter(CType(MySearchConditions(0).SearchValue, Level), MySearchConditions, False)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Level)
+                        Return GetMembersByFilter(CType(MySearchConditions(0).Owner, Level), MySearchConditions, False)
 
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Member)
-                        Return GetMembersByFilter(CType(MySearchConditions(0).SearchValue, Member), MySearchConditions, False)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Member)
+                        Return GetMembersByFilter(CType(MySearchConditions(0).Owner, Member), MySearchConditions, False)
 
                     Case Else
                         Return mvarMembers
@@ -72,14 +72,14 @@ Partial Public Class AdomdCube
                 ' Load members using search condition.
 
                 Select Case True
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Hierarchy)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Hierarchy)
                         Return mvarMembers
 
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Level)
-                        Return GetMembersByFilter(CType(MySearchConditions(0).SearchValue, Level), MySearchConditions, MyInludeMemberProperties)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Level)
+                        Return GetMembersByFilter(CType(MySearchConditions(0).Owner, Level), MySearchConditions, MyInludeMemberProperties)
 
-                    Case MySearchConditions(0).SearchValue.GetType Is GetType(Member)
-                        Return GetMembersByFilter(CType(MySearchConditions(0).SearchValue, Member), MySearchConditions, MyInludeMemberProperties)
+                    Case MySearchConditions(0).Owner.GetType Is GetType(Member)
+                        Return GetMembersByFilter(CType(MySearchConditions(0).Owner, Member), MySearchConditions, MyInludeMemberProperties)
 
                     Case Else
                         Return mvarMembers

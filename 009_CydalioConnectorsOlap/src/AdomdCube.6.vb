@@ -59,7 +59,7 @@ Partial Public Class AdomdCube
             ' An empty collection takes this branch, so the ADOMD refresh below never runs on the
             ' first call.
             If mvarDimensions.Count = 0 Then
-                mydimensions = MyBase.Dimensions
+                mydimensions = Me.Dimensions
             Else
                 mydefinition = Me.ServerCube
                 ' A missing definition, a missing dimension collection or zero dimensions all end

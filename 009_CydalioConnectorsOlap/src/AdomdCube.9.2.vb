@@ -28,7 +28,7 @@ Partial Public Class AdomdCube
         CellSetQuery = ""
         ' The same measure name must appear in both the WITH clause and the SELECT, so it is built
         ' once and reused.
-        MeasureName = "[Measures].[" & GetUniqueName(False, True) & "]|"
+        MeasureName = "[Measures].[" & Cydalio.Common.Strings.GuidHelper.GetGUID(False, True) & "]|"
 
         CellSetQuery += "WITH|"
         CellSetQuery += "MEMBER|"
@@ -79,7 +79,7 @@ Partial Public Class AdomdCube
 
         ' Every query fragment ends in "|"; the whole string goes through FormatMdx before it is
         ' sent.
-        CellSetQuery = FormatMdx(CellSetQuery)
+        CellSetQuery = Common.Constants.CommonRoutines.OptimizeMdxCommand(CellSetQuery)
 
         LevelMembers = New Members()
         AppError = Nothing
@@ -104,17 +104,17 @@ Partial Public Class AdomdCube
                             tmpMember.Name = bfgMember.Name
                             tmpMember.Caption = bfgMember.Caption
 
-                            tmpMember.Attributes.Add("ChildCount", GetType(Long), bfgMember.ChildCount)
+                            tmpMember.MemberProperties.Add("ChildCount", GetType(Long), bfgMember.ChildCount)
 
                             If String.Equals(tmpMember.UniqueName, MyLevel.Hierarchy.DefaultMember) Then
-                                tmpMember.Attributes.Add("IsDefault", GetType(Boolean), True)
+                                tmpMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                             End If
 
                             If bfgMember.MemberProperties IsNot Nothing AndAlso bfgMember.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
 
                                 For Each bfgMemberProperty In bfgMember.MemberProperties
 
-                                    If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.GetByName(bfgMemberProperty.Name) IsNot Nothing Then
+                                    If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.Item(bfgMemberProperty.Name) IsNot Nothing Then
 
                                         tmpMemberProperty = New MemberProperty(tmpMember)
                                         tmpMemberProperty.UniqueName = bfgMemberProperty.UniqueName

@@ -380,6 +380,7 @@ Namespace Connectors.Olap
         ''' </summary>
         ''' <remarks></remarks>
         OperatorOrNot
+        lLineEqual
     End Enum
 
     ''' <summary>
@@ -410,6 +411,10 @@ Namespace Connectors.Olap
         LessThanOrEqualTo = SmallerOrEqual
         GreaterThan = Greater
         GreaterThanOrEqualTo = GreaterOrEqual
+        AtLevel = 10
+        AfterLevel = 11
+        NotLike = 12
+        MemberPropertyOfObject = 13
     End Enum
 
     ''' <summary>
