@@ -46,7 +46,7 @@ Partial Public Class AdomdCube
 
         ' A non-empty result from GetMembers is returned as is. The reconnect and filtered
         ' fetch below only run when it finds nothing.
-        mDimMembers = Me.GetMembers(MyStartLevel, MySearchConditions)
+        mDimMembers = Me.GetAdomdMembersbyCellSet(MyStartLevel, MySearchConditions)
 
         Try
 
@@ -231,7 +231,7 @@ Partial Public Class AdomdCube
                                                                       mSearchCondition.MaxCount, _
                                                                       MyInludeMemberProperties)
 
-                                mDimMembers.Add(mFirstMembers)
+                                mDimMembers.AddRange(mFirstMembers)
 
                             End If
 
@@ -258,7 +258,7 @@ Partial Public Class AdomdCube
                                                                      mSearchCondition.MaxCount, _
                                                                      MyInludeMemberProperties)
 
-                                mDimMembers.Add(mLastMembers)
+                                mDimMembers.AddRange(mLastMembers)
 
                             End If
 
@@ -285,7 +285,7 @@ Partial Public Class AdomdCube
                                                                             mSearchCondition.MaxCount, _
                                                                             MyInludeMemberProperties)
 
-                                mDimMembers.Add(mGreaterThanMembers)
+                                mDimMembers.AddRange(mGreaterThanMembers)
 
                             End If
 
@@ -312,7 +312,7 @@ Partial Public Class AdomdCube
                                                                         mSearchCondition.MaxCount, _
                                                                         MyInludeMemberProperties)
 
-                                mDimMembers.Add(mEqualToMembers)
+                                mDimMembers.AddRange(mEqualToMembers)
 
                             End If
 
@@ -496,7 +496,7 @@ Partial Public Class AdomdCube
 
                             ' Only properties the level declares are copied. Any extra
                             ' properties returned by the server are ignored.
-                            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.GetLevelProperty(mAdomdMemberProperty.UniqueName) IsNot Nothing Then
+                            If MyLevel.LevelProperties IsNot Nothing AndAlso MyLevel.LevelProperties.Count > 0 AndAlso MyLevel.LevelProperties.ItemByUniqueName(mAdomdMemberProperty.UniqueName) IsNot Nothing Then
 
                                 mMemberProperty = New MemberProperty(mMember)
 
@@ -523,7 +523,7 @@ Partial Public Class AdomdCube
                 End If
 
                 ' Members are added in the order ADOMD returns them.
-                mMembers.AddMember(mMember, False)
+                mMembers.Add(mMember, False)
 
             End While
 

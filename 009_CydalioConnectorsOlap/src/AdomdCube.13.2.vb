@@ -54,7 +54,7 @@ Partial Public Class AdomdCube
                 If Not MyStartMember.ServerMember Is Nothing Then
                     VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
-                    VevAdomdParentMember = CType(GetAdomdMembers(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                    VevAdomdParentMember = CType(AdomdMemberFromUniqueName(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                 End If
 
                 If VevAdomdParentMember Is Nothing Then
@@ -124,7 +124,7 @@ Partial Public Class AdomdCube
                 If Not MyStartMember.ServerMember Is Nothing Then
                     VevAdomdParentMember = CType(MyStartMember.ServerMember, Microsoft.AnalysisServices.AdomdClient.Member)
                 Else
-                    VevAdomdParentMember = CType(GetAdomdMembers(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                    VevAdomdParentMember = CType(AdomdMemberFromUniqueName(MyStartMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                 End If
 
                 If VevAdomdParentMember Is Nothing Then
@@ -272,7 +272,7 @@ Partial Public Class AdomdCube
 
                             Catch ex As Exception
                                 Dim VevException As Exception = ex
-                                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.GetAdomdMembers(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                                 If Not VevParentMember Is Nothing Then
                                     VevAdomdMembers = VevParentMember.GetChildren(0, MyTotalMembers, VevStrPropertyNames, VevMemberFilters)
                                 End If
@@ -295,7 +295,7 @@ Partial Public Class AdomdCube
 
             Catch ex As Exception
                 Dim VevException As Exception = ex
-                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.GetAdomdMembers(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
+                Dim VevParentMember As Microsoft.AnalysisServices.AdomdClient.Member = CType(Me.AdomdMemberFromUniqueName(MyAdomdParentMember.UniqueName), Microsoft.AnalysisServices.AdomdClient.Member)
                 If Not VevParentMember Is Nothing Then
                     VevAdomdMembers = VevParentMember.GetChildren(0, MyTotalMembers, VevMemberFilters)
                 End If
@@ -313,12 +313,12 @@ togo1:
                             .Caption = VevAdomdMember.Caption
                             ' ChildCount is kept as Long in the property table, so a caller
                             ' can test for leaf members without another read.
-                            .PropertyTable("ChildCount", GetType(Long)) = VevAdomdMember.ChildCount
+                            .MemberProperties.Add("ChildCount", GetType(Long), VevAdomdMember.ChildCount)
 
                             ' IsDefault is written only for the level's default member; other
                             ' members get no IsDefault entry.
-                            If .UniqueName = MyParentMember.LevelDefaultMemebrUniqueName Then
-                                .PropertyTable("IsDefault", GetType(Boolean)) = True
+                            If .UniqueName = MyParentMember.Hierarchy.DefaultMember Then
+                                .MemberProperties.Add("IsDefault", GetType(Boolean), True)
                             End If
 
                             If Not MyParentMember.Level.LevelProperties Is Nothing Then

@@ -27,7 +27,7 @@ End Property
         Dim MyMembers As New Members
         Dim MyErrorInfo As ApplicationError = Nothing
 
-        Dim MyMDX As String = MySearchConditions.MDX
+        Dim MyMDX As String = LevelSearch.SearchMdx(MyStartLevel, MySearchConditions)
 
         If MyMDX = String.Empty Then
             Return MyMembers

@@ -78,7 +78,7 @@ Partial Public Class AdomdCube
                                     vFilter = New PivotFilter(oAdomdMember.UniqueName, oAdomdMember.Caption, vLevel)
                                     strDefaultMember = String.Empty
                                     vMember = GetMemberFromAdomdMember(oAdomdMember)
-                                    vFilter.Member = vMember
+                                    vFilter.Tag = vMember
                                     strDefaultMember = vLevel.Hierarchy.DefaultMember
 
                                     If Not String.IsNullOrEmpty(strDefaultMember) Then
@@ -90,13 +90,13 @@ Partial Public Class AdomdCube
                                     ' The slicer sets the final Selected value. It is true only
                                     ' when the slicer text contains the member's unique name, by
                                     ' substring match.
-                                    If Not String.IsNullOrEmpty(pData.Slicer) AndAlso pData.Slicer.Contains(oAdomdMember.UniqueName) Then
+                                    If Not String.IsNullOrEmpty(pData.WhereClause) AndAlso pData.WhereClause.Contains(oAdomdMember.UniqueName) Then
                                         vFilter.Selected = True
                                     Else
                                         vFilter.Selected = False
                                     End If
 
-                                    oKPIResult.Filters.Add(vFilter)
+                                    oKPIResult.PivotFilters.Add(vFilter)
                                 End If
 
                             Next

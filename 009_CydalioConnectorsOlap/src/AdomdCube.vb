@@ -312,6 +312,16 @@ Partial Public Class AdomdCube
         End Get
     End Property
 
+    ''' <summary>Measure groups come with the measures of the measures level; they are read once.</summary>
+    Private Sub ExtractMeasureGroups()
+        If MeasureLevel IsNot Nothing AndAlso MeasureLevel.UserMeasureGroups.Count = 0 Then ExtractMeasures(MeasureLevel)
+    End Sub
+
+    ''' <summary>The values reach the client already typed, so they are kept as they are.</summary>
+    Private Shared Function ConvertXMLAContentTypeToADOMDContentType(ByVal value As Object) As Object
+        Return value
+    End Function
+
     Private Function GetCachedMembers(ByVal MyLevel As Level) As Members
         Dim MyMembers As New Members
         For Each MyMember As Member In CachedMembers

@@ -60,15 +60,15 @@ Partial Public Class LevelSearch
                 If SearchConditions(_SearchCondition).ConditionType <> SearchConditionTypeEnum.Unlimited Then
 
                     'conditions part
-                    Select Case SearchConditions(_SearchCondition).SearchSelectionTypeSortOrder
-                        Case SearchOperatorTypeEnum.None
-                        Case SearchOperatorTypeEnum.And
+                    Select Case SearchConditions(_SearchCondition).OperatorType
+                        Case SearchOperatorTypeEnum.OperatorNone
+                        Case SearchOperatorTypeEnum.OperatorAnd
                             _SearchMdx &= "AND" & vbNewLine
-                        Case SearchOperatorTypeEnum.Or
+                        Case SearchOperatorTypeEnum.OperatorOr
                             _SearchMdx &= "OR" & vbNewLine
-                        Case SearchOperatorTypeEnum.AndNot
+                        Case SearchOperatorTypeEnum.OperatorAndNot
                             _SearchMdx &= "AND NOT" & vbNewLine
-                        Case SearchOperatorTypeEnum.OrNot
+                        Case SearchOperatorTypeEnum.OperatorOrNot
                             _SearchMdx &= "OR NOT" & vbNewLine
                     End Select
 
@@ -141,16 +141,16 @@ Partial Public Class LevelSearch
                     For _ConditionProperty = 0 To SearchConditions(_SearchCondition).MemberPropertyConditions.Count - 1
                         CurrentProp = SearchConditions(_SearchCondition).MemberPropertyConditions(_ConditionProperty)
 
-                        Select Case CurrentProp.SearchSelectionTypeSortOrder
-                            Case SearchOperatorTypeEnum.None
+                        Select Case CurrentProp.OperatorType
+                            Case SearchOperatorTypeEnum.OperatorNone
                                 _SearchMdx &= "AND" & vbNewLine
-                            Case SearchOperatorTypeEnum.And
+                            Case SearchOperatorTypeEnum.OperatorAnd
                                 _SearchMdx &= "AND" & vbNewLine
-                            Case SearchOperatorTypeEnum.Or
+                            Case SearchOperatorTypeEnum.OperatorOr
                                 _SearchMdx &= "OR" & vbNewLine
-                            Case SearchOperatorTypeEnum.AndNot
+                            Case SearchOperatorTypeEnum.OperatorAndNot
                                 _SearchMdx &= "AND NOT" & vbNewLine
-                            Case SearchOperatorTypeEnum.OrNot
+                            Case SearchOperatorTypeEnum.OperatorOrNot
                                 _SearchMdx &= "OR NOT" & vbNewLine
                         End Select
 

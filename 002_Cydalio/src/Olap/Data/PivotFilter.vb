@@ -100,6 +100,12 @@ Public Class PivotFilter
         End Set
     End Property
 
+    Public Property Selected As Boolean
+    Public Sub New(ByVal MyUniqueName As String, ByVal MyCaption As String, ByVal MyLevel As Level)
+        mvarUniqueName = MyUniqueName
+        mvarCaption = MyCaption
+        mvarLevel = MyLevel
+    End Sub
     ''' <summary>
     ''' The constructor is private, so only code inside this class, such as Clone, can create
     ''' instances.
