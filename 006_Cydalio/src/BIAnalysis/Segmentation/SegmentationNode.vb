@@ -29,6 +29,14 @@ Namespace BIAnalysis.Segmentation
 
     End Sub
 
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Component Designer.
+        InitializeComponent()
+
+    End Sub
+
     ' Summary:
     '     Releases the unmanaged resources used by the System.ComponentModel.Component
     '     and optionally releases the managed resources.
