@@ -135,10 +135,10 @@ Partial Public Class AdomdCube
                     NewMeasureGroup.Name = NewMeasure.GroupName
                     NewMeasureGroup.UniqueName = Me.UniqueName + ".[" + NewMeasureGroup.Name + "]"
 
-                    MyLevel.UserMeasureGroups.Add(NewMeasureGroup)
+                    MyLevel.ServerMeasureGroups.Add(NewMeasureGroup)
 
-                    If Not MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                        CType(MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup). _
+                    If Not MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
+                        CType(MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup). _
                             AddMeasureToMeasureGroup(NewMeasure)
                     End If
 
@@ -150,8 +150,8 @@ Partial Public Class AdomdCube
                         NewMeasureDisplayFolder.Name = NewMeasure.DisplayFolder
                         NewMeasureDisplayFolder.UniqueName = NewMeasureGroup.UniqueName & ".[" & NewMeasureDisplayFolder.Name & "]"
 
-                        If Not MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
-                            CType(MyLevel.UserMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup).MeasureDisplayFolders. _
+                        If Not MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName) Is Nothing Then
+                            CType(MyLevel.ServerMeasureGroups.Item(NewMeasure.GroupName), MeasureGroup).MeasureDisplayFolders. _
                                 Add(NewMeasureDisplayFolder)
                         End If
 

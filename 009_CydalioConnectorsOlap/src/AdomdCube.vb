@@ -90,7 +90,7 @@ Partial Public Class AdomdCube
                 Dim MyLevel As Level = MeasureLevel
                 If Not MyLevel Is Nothing Then
                     If Server.MajorVersion > 0 Then
-                        Dim MyMeasureGroups As MeasureGroups = MyLevel.UserMeasureGroups
+                        Dim MyMeasureGroups As MeasureGroups = MyLevel.ServerMeasureGroups
                         If Not MyMeasureGroups Is Nothing AndAlso MyMeasureGroups.Count > 0 Then
                             For Each MyMeasureGroup In MyMeasureGroups
                                 ' Cleared first so that repeated loads do not append duplicate
@@ -314,7 +314,7 @@ Partial Public Class AdomdCube
 
     ''' <summary>Measure groups come with the measures of the measures level; they are read once.</summary>
     Private Sub ExtractMeasureGroups()
-        If MeasureLevel IsNot Nothing AndAlso MeasureLevel.UserMeasureGroups.Count = 0 Then ExtractMeasures(MeasureLevel)
+        If MeasureLevel IsNot Nothing AndAlso MeasureLevel.ServerMeasureGroups.Count = 0 Then ExtractMeasures(MeasureLevel)
     End Sub
 
     ''' <summary>The values reach the client already typed, so they are kept as they are.</summary>

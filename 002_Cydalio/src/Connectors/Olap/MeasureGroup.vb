@@ -162,7 +162,7 @@ Public Class MeasureGroup
                 Exit Sub
             End If
             ' Determine if this item has already been added
-            If mvarMeasures.Count > 0 Then
+            If Me.Measures.Count > 0 Then
                 For Each MyMeasure As Measure In mvarMeasures
                     ' Names are compared upper-cased, so "Sales" and "SALES" count as the same
                     ' measure and the second one is not added.
