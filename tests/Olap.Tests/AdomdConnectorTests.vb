@@ -1,0 +1,33 @@
+Imports Cydalio.Connectors.Olap
+Imports Microsoft.AnalysisServices.AdomdClient
+Imports Xunit
+
+''' <summary>
+''' The ADOMD connector over the stand-in's sample cube (SampleCube.xml, named by the Data Source):
+''' the server opens its database and cube, which list their dimensions and measures, and a
+''' two-axis query of the pivot's form sums the fact rows.
+''' </summary>
+Public Class AdomdConnectorTests
+
+    <Fact>
+    Public Sub TheSampleCubeListsItsObjectsAndATwoAxisQuerySumsTheFacts()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Assert.Null(MyError)
+        Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
+
+        Assert.Equal({"[Measures]", "[Date]", "[Product]", "[Store]"}, MyCube.Dimensions.Select(Function(D) D.UniqueName).ToArray())
+        Assert.Equal({"[Measures].[Sales Amount]", "[Measures].[Quantity]", "[Measures].[Cost]"}, MyCube.Measures.Select(Function(M) M.UniqueName).ToArray())
+
+        Dim MyResult As New AdomdMDXResult(MyCube)
+        MyResult.MdxCommand = "SELECT" & vbCrLf & "NON EMPTY {[Measures].[Sales Amount]} ON AXIS(0)," & vbCrLf &
+                              "NON EMPTY {[Date].[Calendar].[Year].MEMBERS} ON AXIS(1)" & vbCrLf & "FROM [Sales]"
+        MyResult.ExecuteQuery()
+        Assert.False(MyResult.HasErrors)
+        Dim MyCellSet As CellSet = CType(MyResult.Result, CellSet)
+        Assert.Equal({"2023", "2024"}, MyCellSet.Axes(1).Positions.Cast(Of Position).Select(Function(P) P.Members(0).Caption).ToArray())
+        Assert.Equal({53959.0, 41212.0}, MyCellSet.Cells.Cast(Of Cell).Select(Function(C) CDbl(C.Value)).ToArray())
+    End Sub
+
+End Class
