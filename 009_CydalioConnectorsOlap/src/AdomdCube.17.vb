@@ -224,7 +224,7 @@ Partial Public Class AdomdCube
             MyMDX = MyMDX & "}" & vbNewLine
             MyMDX = MyMDX & "ON AXIS(0)" & vbNewLine
             MyMDX = MyMDX & "FROM" & vbNewLine
-            MyMDX = MyMDX & "[" & Me.CubeName & "]"
+            MyMDX = MyMDX & "[" & Me.Name & "]"
 
             MyApplicationError = Nothing
 
@@ -352,7 +352,7 @@ Partial Public Class AdomdCube
         MyMDX = MyMDX & "}" & vbNewLine
         MyMDX = MyMDX & "ON AXIS(0)" & vbNewLine
         MyMDX = MyMDX & "FROM" & vbNewLine
-        MyMDX = MyMDX & "[" & Me.CubeName & "]" & vbNewLine
+        MyMDX = MyMDX & "[" & Me.Name & "]" & vbNewLine
 
         Try
 

@@ -15,7 +15,7 @@ Public Class AdomdCube
         Try
             ' Every provider type reaches Case Else. If that lookup throws, the Catch swallows it
             ' and the schema queries below run instead.
-            Select Case Me.GetProviderType
+            Select Case Me.Server.ServerType
 
                 Case Else
                     ResultActions = Me.GetActions(MyCoordinate)
@@ -34,7 +34,7 @@ Public Class AdomdCube
 
         Try
             With MyRestrictions
-                .Add("CATALOG_NAME", Me.Connection.Database)
+                .Add("CATALOG_NAME", Me.Database.Name)
                 .Add("SCHEMA_NAME", Nothing)
                 .Add("CUBE_NAME", Me.Name)
                 .Add("ACTION_NAME", Nothing)
@@ -44,11 +44,11 @@ Public Class AdomdCube
 
                 ' For Essbase, each enum value is sent as the fixed number listed here. A value
                 ' not listed adds no INVOCATION restriction.
-                If Me.GetProviderType = OlapServerType.Essbase Then
+                If Me.Server.ServerType = OlapServerType.Essbase Then
                     Select Case MyInvocationType
                         Case ActionInvocationTypeEnum.Interactive
                             .Add("INVOCATION", 1)
-                        Case ActionInvocationTypeEnum.OnOpen
+                        Case ActionInvocationTypeEnum.CubeOpen
                             .Add("INVOCATION", 2)
                         Case ActionInvocationTypeEnum.Batch
                             .Add("INVOCATION", 4)
@@ -63,11 +63,11 @@ Public Class AdomdCube
 
             Dim cn As AdomdConnection
 
-            If Me.Connection Is Nothing Then
+            If Me.Database.ActiveConnection Is Nothing Then
                 Return myActions
             End If
 
-            cn = CType(Me.Connection, AdomdConnection)
+            cn = CType(Me.Database.ActiveConnection, AdomdConnection)
 
             If cn.State = ConnectionState.Closed Then
                 cn.Open()
@@ -99,7 +99,7 @@ Public Class AdomdCube
             ' invocation. The caller's coordinate and invocation types are not used here.
             Dim MyRestrictionsArray(7) As String
 
-            MyRestrictionsArray(0) = Me.Connection.Database
+            MyRestrictionsArray(0) = Me.Database.Name
             MyRestrictionsArray(1) = Nothing
             MyRestrictionsArray(2) = Me.Name
             MyRestrictionsArray(3) = Nothing
@@ -108,13 +108,13 @@ Public Class AdomdCube
             MyRestrictionsArray(6) = "8"
             MyRestrictionsArray(7) = "0"
 
-            If Me.Connection Is Nothing Then
+            If Me.Database.ActiveConnection Is Nothing Then
                 Return myActions
             End If
 
             Dim acCn As AdomdConnection
 
-            acCn = CType(Me.Connection, AdomdConnection)
+            acCn = CType(Me.Database.ActiveConnection, AdomdConnection)
 
             If acCn.State = ConnectionState.Closed Then
                 acCn.Open()
@@ -146,7 +146,7 @@ Public Class AdomdCube
             ' Seven slots. The invocation position is left out, so no invocation filter is sent.
             Dim MyRestrictionsArray2(6) As String
 
-            MyRestrictionsArray2(0) = Me.Connection.Database
+            MyRestrictionsArray2(0) = Me.Database.Name
             MyRestrictionsArray2(1) = Nothing
             MyRestrictionsArray2(2) = Me.Name
             MyRestrictionsArray2(3) = Nothing
@@ -154,13 +154,13 @@ Public Class AdomdCube
             MyRestrictionsArray2(5) = MyCoordinate
             MyRestrictionsArray2(6) = "4"
 
-            If Me.Connection Is Nothing Then
+            If Me.Database.ActiveConnection Is Nothing Then
                 Return myActions
             End If
 
             Dim thisCn As AdomdConnection
 
-            thisCn = CType(Me.Connection, AdomdConnection)
+            thisCn = CType(Me.Database.ActiveConnection, AdomdConnection)
 
             If thisCn.State = ConnectionState.Closed Then
                 thisCn.Open()
@@ -206,15 +206,15 @@ Public Class AdomdCube
                     End If
 
                     If Not IsDBNull(dr.Item("ACTION_TYPE")) Then
-                        MyAction.ActionType = CInt(CStr(dr.Item("ACTION_TYPE")))
+                        MyAction.Type = CInt(CStr(dr.Item("ACTION_TYPE")))
                     End If
 
                     If Not IsDBNull(dr.Item("INVOCATION")) Then
-                        MyAction.Invocation = CInt(CStr(dr.Item("INVOCATION")))
+                        MyAction.InvocationType = CInt(CStr(dr.Item("INVOCATION")))
                     End If
 
                     If Not IsDBNull(dr.Item("APPLICATION")) Then
-                        MyAction.Application = CStr(dr.Item("APPLICATION"))
+                        MyAction.ApplicationName = CStr(dr.Item("APPLICATION"))
                     End If
 
                     myActions.Add(MyAction)
@@ -244,7 +244,7 @@ Public Class AdomdCube
 
         Try
             Dim pt As OlapServerType
-            pt = Me.GetProviderType
+            pt = Me.Server.ServerType
 
             Select Case pt
                 Case Else

@@ -28,7 +28,7 @@ Partial Public Class AdomdCube
 					' name, action type, coordinate, coordinate type. Nothing leaves a column
 					' unrestricted.
 					Dim MyRestrictions(6) As String
-					MyRestrictions(0) = Me.Parent.Name
+					MyRestrictions(0) = Me.Database.Name
 					MyRestrictions(1) = Nothing
 					MyRestrictions(2) = Me.Name
 					MyRestrictions(3) = Nothing
@@ -36,10 +36,10 @@ Partial Public Class AdomdCube
 					MyRestrictions(5) = MyCoordinate
 					MyRestrictions(6) = CoordType.ToString
 
-					If Me.Parent.AdomdConnection Is Nothing Then
+					If Me.Database.ActiveConnection Is Nothing Then
 						Return RetVal2
 					End If
-					Dim cnnMydb As AdomdConnection = Me.Parent.AdomdConnection
+					Dim cnnMydb As AdomdConnection = Me.Database.ActiveConnection
 					' The connection is opened only when it is closed, and it is left open
 					' afterwards.
 					If (cnnMydb.State = ConnectionState.Closed) Then
@@ -58,7 +58,7 @@ Partial Public Class AdomdCube
 								Dim MyAction As Action
 								MyAction = New Action(Me)
 								' Coordinate comes from the argument, not from the row.
-								MyAction.Coordinate = MyCoordinate
+								MyAction.CoordinateName = MyCoordinate
 								If Not (IsDBNull(MyRow("ACTION_NAME"))) Then
 
 									MyAction.Name = MyRow("ACTION_NAME")
@@ -88,17 +88,17 @@ Partial Public Class AdomdCube
 
 								If Not (IsDBNull(MyRow("ACTION_TYPE"))) Then
 
-									MyAction.ActionType = CType(MyRow("ACTION_TYPE"), ActionTypeEnum)
+									MyAction.Type = CType(MyRow("ACTION_TYPE"), ActionTypeEnum)
 								End If
 
 								If Not (IsDBNull(MyRow("INVOCATION"))) Then
 
-									MyAction.Invocation = CType(MyRow("INVOCATION"), ActionInvocationTypeEnum)
+									MyAction.InvocationType = CType(MyRow("INVOCATION"), ActionInvocationTypeEnum)
 								End If
 
 								If Not (IsDBNull(MyRow("APPLICATION"))) Then
 
-									MyAction.Application = MyRow("APPLICATION")
+									MyAction.ApplicationName = MyRow("APPLICATION")
 								End If
 								RetVal2.Add(MyAction)
 
@@ -124,7 +124,7 @@ Partial Public Class AdomdCube
 			If Not (MyCoord Is Nothing OrElse MyCoord.Length <= 0) Then
 				For Each CoordType As Integer In MyCoord
 					Dim MyRestrictions As AdomdRestrictionCollection = New AdomdRestrictionCollection
-					MyRestrictions.Add("CATALOG_NAME", Me.Parent.Name)
+					MyRestrictions.Add("CATALOG_NAME", Me.Database.Name)
 					MyRestrictions.Add("SCHEMA_NAME", Nothing)
 					MyRestrictions.Add("CUBE_NAME", Me.Name)
 					MyRestrictions.Add("ACTION_NAME", Nothing)
@@ -134,10 +134,10 @@ Partial Public Class AdomdCube
 
 					' A missing connection here returns RetVal2 directly, so GetActions2000 is
 					' never tried.
-					If Me.Parent.AdomdConnection Is Nothing Then
+					If Me.Database.ActiveConnection Is Nothing Then
 						Return RetVal2
 					End If
-					Dim cnnMydb As AdomdConnection = Me.Parent.AdomdConnection
+					Dim cnnMydb As AdomdConnection = Me.Database.ActiveConnection
 					If (cnnMydb.State = ConnectionState.Closed) Then
 						cnnMydb.Open()
 					End If
@@ -154,7 +154,7 @@ Partial Public Class AdomdCube
 
 								Dim MyAC As Action
 								MyAC = New Action(Me)
-								MyAC.Coordinate = MyCoordinate
+								MyAC.CoordinateName = MyCoordinate
 								If Not (IsDBNull(MyRow("ACTION_NAME"))) Then
 
 									MyAC.Name = MyRow("ACTION_NAME")
@@ -182,17 +182,17 @@ Partial Public Class AdomdCube
 
 								If Not (IsDBNull(MyRow("ACTION_TYPE"))) Then
 
-									MyAC.ActionType = CType(MyRow("ACTION_TYPE"), ActionTypeEnum)
+									MyAC.Type = CType(MyRow("ACTION_TYPE"), ActionTypeEnum)
 								End If
 
 								If Not (IsDBNull(MyRow("INVOCATION"))) Then
 
-									MyAC.Invocation = CType(MyRow("INVOCATION"), ActionInvocationTypeEnum)
+									MyAC.InvocationType = CType(MyRow("INVOCATION"), ActionInvocationTypeEnum)
 								End If
 
 								If Not (IsDBNull(MyRow("APPLICATION"))) Then
 
-									MyAC.Application = MyRow("APPLICATION")
+									MyAC.ApplicationName = MyRow("APPLICATION")
 								End If
 
 								RetVal2.Add(MyAC)

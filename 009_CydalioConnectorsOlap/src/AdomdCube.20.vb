@@ -39,7 +39,7 @@ Partial Public Class AdomdCube
                     ' rowset in its fixed order. Nothing leaves a restriction unset, index 5
                     ' carries the coordinate and index 6 the coordinate type.
                     Dim arr(6) As String
-                    arr(0) = RawCubeName
+                    arr(0) = Name
                     arr(1) = Nothing
                     arr(2) = Name
                     arr(3) = Nothing
@@ -47,14 +47,14 @@ Partial Public Class AdomdCube
                     arr(5) = MyCoordinate
                     arr(6) = iEnum.ToString
 
-                    If EncapsulateConnection.UnderlyingConnection Is Nothing Then
+                    If Database.ActiveConnection Is Nothing Then
                         ' Without a connection, the actions gathered so far are returned (none on
                         ' the first pass).
                         Return c
                     Else
                         ' Get a DataSet containing all the Actions contained in the model.
 
-                        Dim cn As AdomdConnection = EncapsulateConnection.UnderlyingConnection
+                        Dim cn As AdomdConnection = Database.ActiveConnection
 
                         ' Only a closed connection is reopened; any other state is used as it is.
                         If cn.State = ConnectionState.Closed Then cn.Open()
@@ -78,7 +78,7 @@ Partial Public Class AdomdCube
                                 With a
                                     ' Every action records the coordinate that was asked for, not
                                     ' one read from the row.
-                                    .CoordinateExpression = MyCoordinate
+                                    .CoordinateName = MyCoordinate
 
                                     ' A column that fails the nzString check leaves the Action's
                                     ' own value in place.
@@ -105,15 +105,15 @@ Partial Public Class AdomdCube
                                     End If
 
                                     If Not nzString(r("INVOCATION")) Then
-                                        .Invocation = CType(CInt(r("INVOCATION")), ActionInvocationTypeEnum)
+                                        .InvocationType = CType(CInt(r("INVOCATION")), ActionInvocationTypeEnum)
                                     End If
 
                                     If Not nzString(r("APPLICATION")) Then
-                                        .Application = CStr(r("APPLICATION"))
+                                        .ApplicationName = CStr(r("APPLICATION"))
                                     End If
 
                                     If Not nzString(r("ACTION_TYPE")) Then
-                                        .ActionType = CType(CInt(r("ACTION_TYPE")), ActionTypeEnum)
+                                        .Type = CType(CInt(r("ACTION_TYPE")), ActionTypeEnum)
                                     End If
                                 End With
 
