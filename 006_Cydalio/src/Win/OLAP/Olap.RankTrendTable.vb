@@ -13,9 +13,9 @@ Namespace Win.OLAP
 
     Partial Public MustInherit Class RankTrendTable
         Inherits C1.Win.C1FlexGrid.C1FlexGrid
-        Implements Solutions.IQueryHistory, Olap.Data.IPivotProperty, ISparklineInfo
-        Implements Solutions.IQuery, Olap.Data.IPivotStyle, Common.IColorSchema
-        Implements Olap.Data.IOlapInfo, INewWindow, Common.ILicense
+        Implements Solutions.IQueryHistory, Cydalio.Olap.Data.IPivotProperty, ISparklineInfo
+        Implements Solutions.IQuery, Cydalio.Olap.Data.IPivotStyle, Common.IColorSchema
+        Implements Cydalio.Olap.Data.IOlapInfo, INewWindow, Common.ILicense
         Implements Common.ISuperToolTip, IPivotTableStyle, Common.ILocalization
 
 #Region " Localization and Translation "

@@ -59,12 +59,12 @@ Partial Public Class FormNamedSet
         End Get
     End Property
 #End Region
-    Public ReadOnly Property NamedSet() As Olap.NamedSet
+    Public ReadOnly Property NamedSet() As Cydalio.Connectors.Olap.NamedSet
         Get
             Return mvarNamedSet
         End Get
     End Property
-    Public ReadOnly Property NamedSetGroup() As Olap.NamedSetGroup
+    Public ReadOnly Property NamedSetGroup() As Cydalio.Connectors.Olap.NamedSetGroup
         Get
             Return mvarNamedSetGroup
         End Get
@@ -89,22 +89,22 @@ Partial Public Class FormNamedSet
     ''' <value>The hierarchies; their names are shown seperated by "|"</value>
     ''' <returns>The hierarchies</returns>
     ''' <remarks></remarks>
-    Public Property Hierarchies() As Olap.Hierarchies
+    Public Property Hierarchies() As Cydalio.Connectors.Olap.Hierarchies
         Get
             ' Never returns Nothing. An empty collection is created on first read and kept.
             If mvarHiearchies Is Nothing Then
-                mvarHiearchies = New Olap.Hierarchies
+                mvarHiearchies = New Cydalio.Connectors.Olap.Hierarchies
             End If
             Return mvarHiearchies
         End Get
-        Set(ByVal value As Olap.Hierarchies)
+        Set(ByVal value As Cydalio.Connectors.Olap.Hierarchies)
             mvarHiearchies = value
 
             ' Nothing or an empty collection is still stored, but InputHierarchies keeps its
             ' previous text and Tag.
             If mvarHiearchies IsNot Nothing AndAlso mvarHiearchies.Count > 0 Then
                 InputHierarchies.Text = ""
-                For Each hierarchy As Olap.Hierarchy In mvarHiearchies
+                For Each hierarchy As Cydalio.Connectors.Olap.Hierarchy In mvarHiearchies
                     ' The separator goes only between names. For example, hierarchies "A" and "B"
                     ' give "A|B".
                     If Not String.IsNullOrEmpty(InputHierarchies.Text) Then
@@ -142,27 +142,27 @@ Partial Public Class FormNamedSet
         ' The test uses the exact runtime type, so a subclass of any listed type matches no case
         ' and inserts nothing.
         Select Case True
-            Case dragItem.GetType Is GetType(Olap.Cube)
-                itemText = CType(dragItem, Olap.Cube).Name
-            Case dragItem.GetType Is GetType(Olap.Dimension)
-                itemText = CType(dragItem, Olap.Dimension).Name
-            Case dragItem.GetType Is GetType(Olap.Hierarchy)
-                itemText = CType(dragItem, Olap.Hierarchy).Name
-            Case dragItem.GetType Is GetType(Olap.Level)
-                itemText = CType(dragItem, Olap.Level).Name
-            Case dragItem.GetType Is GetType(Olap.Member)
-                itemText = CType(dragItem, Olap.Member).Name
-            Case dragItem.GetType Is GetType(Olap.Measure)
-                itemText = CType(dragItem, Olap.Measure).Name
-            Case dragItem.GetType Is GetType(Olap.CalculatedMember)
-                itemText = CType(dragItem, Olap.CalculatedMember).Name
-            Case dragItem.GetType Is GetType(Olap.CalculatedSet)
-                itemText = CType(dragItem, Olap.CalculatedSet).Name
-            Case dragItem.GetType Is GetType(Olap.NamedSet)
-                itemText = CType(dragItem, Olap.NamedSet).Name
-            Case dragItem.GetType Is GetType(Olap.PivotQueryFunction)
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Cube)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Cube).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Dimension)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Dimension).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Hierarchy)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Hierarchy).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Level)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Level).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Member)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Member).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.Measure)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.Measure).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.CalculatedMember).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.CalculatedSet).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.NamedSet)
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.NamedSet).Name
+            Case dragItem.GetType Is GetType(Cydalio.Connectors.Olap.PivotQueryFunction)
                 ' Query functions insert their ToString text rather than a Name.
-                itemText = CType(dragItem, Olap.PivotQueryFunction).ToString
+                itemText = CType(dragItem, Cydalio.Connectors.Olap.PivotQueryFunction).ToString
             Case Else
                 Return
         End Select
