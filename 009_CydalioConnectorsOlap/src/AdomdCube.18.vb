@@ -139,7 +139,7 @@ Partial Public Class AdomdCube
         Dim CellSet As ADOMD.CellSet
         Dim MdxCommand As New ADOMD.AdomdCommand(Command, Connection)
 
-        MdxCommand.Parameters.Add(New ADOMD.AdomdParameter With {.ParameterName = "MemberUniqueName", .Value = MemberUniqueName})
+        MdxCommand.Parameters.Add("MemberUniqueName", MemberUniqueName)
 
         ' Use the member shortcut to efficiently restrieve the member
         CellSet = MdxCommand.ExecuteCellSet()

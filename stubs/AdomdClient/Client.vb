@@ -66,6 +66,11 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Public Sub New()
         End Sub
 
+        Public Sub New(parameterName As String, value As Object)
+            Me.ParameterName = parameterName
+            Me.Value = value
+        End Sub
+
         Public Property ParameterName As String = ""
         Public Property Value As Object
     End Class
@@ -76,6 +81,10 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Public Overloads Function Add(parameter As AdomdParameter) As AdomdParameter
             MyBase.Add(parameter)
             Return parameter
+        End Function
+
+        Public Overloads Function Add(parameterName As String, value As Object) As AdomdParameter
+            Return Add(New AdomdParameter(parameterName, value))
         End Function
     End Class
 
