@@ -34,21 +34,21 @@ Partial Public Class DialogCubeConnection
         mvarDataSourceClient = MyDataSource.DataSourceClient
         mvarDataSource = MyDataSource
         ' The cube is read only when the data source has one; otherwise mvarCube stays Nothing.
-        If MyDataSource.HasCube Then
+        If MyDataSource.IsCubeAvailable Then
             mvarCube = MyDataSource.Cube
         End If
 
         ' These assignments run while mvarFirstPass is True, so OnDataSourceChanged does not react
         ' to them.
-        Me.cmbDataSource.Text = MyDataSource.Name
-        Me.cmbServer.SelectedItem = MyDataSource.Server
-        Me.txtDatabaseName.Text = MyDataSource.Database
+        Me.txtDSName.Text = MyDataSource.DisplayName
+        Me.CboServers.Text = MyDataSource.ServerName
+        Me.txtDatabaseName.Text = MyDataSource.DatabaseName
         Me.txtCubeName.Text = MyDataSource.CubeName
 
         mvarIsEdit = True
         mvarDSName = String.Empty
 
-        Me.ImageList = MyImageList
+        Me.ImageList16 = MyImageList
         ' Replaces the button text that Initialise set.
         Me.ButtonConnect.Text = Me.ConnectButtonText
         InitialiseServers("")
@@ -58,7 +58,7 @@ Partial Public Class DialogCubeConnection
         Me.KeyPreview = True
         Me.ColorSchema = myColorSchema
 
-        UpdateButtons()
+        UpdateButtonStatus()
         InitialiseEditMode()
         RestoreFromDataSource()
 
@@ -87,7 +87,7 @@ Partial Public Class DialogCubeConnection
         mvarIsEdit = False
         mvarDSName = String.Empty
 
-        Me.ImageList = MyImageList
+        Me.ImageList16 = MyImageList
         Me.ButtonConnect.Text = Me.ConnectButtonText
         InitialiseServers("")
         mvarFirstPass = False
@@ -97,7 +97,7 @@ Partial Public Class DialogCubeConnection
         Me.ColorSchema = myColorSchema
 
         RestoreFromDataSource()
-        UpdateButtons()
+        UpdateButtonStatus()
 
     End Sub
 
@@ -143,31 +143,49 @@ Partial Public Class DialogCubeConnection
     End Sub
 
     ''' <summary>
+    ''' Shows the edited data source's name, server, database and cube; a new connection has none.
+    ''' </summary>
+    Private Sub RestoreFromDataSource()
+        If mvarDataSource Is Nothing Then Exit Sub
+        Me.txtDSName.Text = mvarDataSource.DisplayName
+        Me.CboServers.Text = mvarDataSource.ServerName
+        Me.txtDatabaseName.Text = mvarDataSource.DatabaseName
+        Me.txtCubeName.Text = mvarDataSource.CubeName
+    End Sub
+
+    ''' <summary>
+    ''' The registered server the combo names, or Nothing.
+    ''' </summary>
+    Private Function GetCurrentServer() As Cydalio.Connectors.Olap.Server
+        Return mvarDataSourceClient.OlapClient.Server(CboServers.Text, Nothing, False)
+    End Function
+
+    ''' <summary>
     ''' Sets the localised captions and tooltips. An exception ends the remaining assignments
     ''' without reaching the caller.
     ''' </summary>
     Private Sub Initialise()
         Try
-            Me.Text = CubeConnect_Title
+            Me.Text = My.Resources.PowerPanels.CubeConnect_Title
 
             ' initialise buttons
-            Me.ButtonConnect.Text = CubeConnect_Buttons_Select
+            Me.ButtonConnect.Text = My.Resources.PowerPanels.ELEMENT_SELECT
 
             ' initialise labels
-            Me.lblDatabase.Text = CubeConnect_Labels_Database
-            Me.lblDataSource.Text = CubeConnect_Labels_DataSource
-            Me.lblCube.Text = CubeConnect_Labels_Cube
+            Me.GHDatabase.Text = My.Resources.PowerPanels.ELEMENT_DATABASE
+            Me.GHName.Text = My.Resources.PowerPanels.CubeConnect_Labels_DataSource
+            Me.GHCube.Text = My.Resources.PowerPanels.ELEMENT_CUBE
 
             ' initialise tooltips
-            Me.lblDatabase.ToolTipText = CubeConnect_Tooltips_Database
-            Me.lblDataSource.ToolTipText = CubeConnect_Tooltips_DataSource
-            Me.lblCube.ToolTipText = CubeConnect_Tooltips_Cube
-            Me.txtDatabaseName.ToolTipText = CubeConnect_Tooltips_DatabaseName
-            Me.txtCubeName.ToolTipText = CubeConnect_Tooltips_CubeName
-            Me.cmbDataSource.ToolTipText = CubeConnect_Tooltips_DataSourceCombo
+            Me.GHDatabase.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_Database
+            Me.GHName.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_DataSource
+            Me.GHCube.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_Cube
+            Me.txtDatabaseName.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_DatabaseName
+            Me.txtCubeName.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_CubeName
+            Me.txtDSName.ToolTipText = My.Resources.PowerPanels.CubeConnect_Tooltips_DataSourceCombo
 
-            Me.btnCancel.Text = btncancel
-            Me.btnOK.Text = btnOk
+            Me.ButtonCancel.Text = My.Resources.PowerPanels.ELEMENT_CANCEL
+            Me.ButtonOK.Text = My.Resources.PowerPanels.ELEMENT_ACCEPT
         Catch ex As Exception
         End Try
     End Sub
@@ -204,13 +222,13 @@ Partial Public Class DialogCubeConnection
         ' Skipped during construction, before the servers have been loaded.
         If mvarFirstPass Then Exit Sub
 
-        UpdateButtons()
+        UpdateButtonStatus()
         ' Both buttons are enabled first and then disabled again when no server is selected.
         ButtonConnect.Enabled = True
-        btnOK.Enabled = True
+        ButtonOK.Enabled = True
         If IsNothing(GetCurrentServer()) Then
             ButtonConnect.Enabled = False
-            btnOK.Enabled = False
+            ButtonOK.Enabled = False
         End If
     End Sub
 
@@ -221,7 +239,7 @@ Partial Public Class DialogCubeConnection
     ''' <summary>
     ''' Clears DialogOk so a caller that reads it after closing sees the dialog as cancelled.
     ''' </summary>
-    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         mvarDialogOk = False
         Me.Close()
     End Sub

@@ -3,9 +3,9 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
 
 #End Region 'Declarations
 #Region "Event Handlers"
-    Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonHelp.Click
     End Sub
-    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
         Dim MyDataSource As Cydalio.Solutions.DataSource
         Dim MyUpdateError As Cydalio.Common.ErrorInfo.ApplicationError
         Dim MyRegisterError As Cydalio.Common.ErrorInfo.ApplicationError
@@ -13,7 +13,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
             If mvarIsEdit Then
                 If mvarDataSource Is Nothing Then Exit Sub
 
-                Me.mvarDSName = Me.txtName.Text
+                Me.mvarDSName = Me.txtDSName.Text
 
                 'Check if name is valid
                 If Not Me.CheckItemName(Me.mvarDSName) Then Exit Sub
@@ -22,39 +22,15 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
                 If mvarCube Is Nothing Then Exit Sub
 
                 MyDataSource = Nothing
-                ' Owner and description are passed only when details are shown and defaults are
-                ' off. Otherwise the shorter constructor is used.
-                If Me.chkDetails.Checked Then
-                    If Me.chkDefaults.Checked Then
-                        ' Reusing the existing ID makes the update apply to the same data source
-                        ' instead of registering another one.
-                        MyDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                                              mvarDSName, _
-                                                              mvarDataSource.ID, _
-                                                              mvarServerName, mvarDatabaseName, _
-                                                              mvarCubeName, _
-                                                              mvarCube.GetDescription().ToString())
-                    Else
-                        MyDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                                              mvarDSName, _
-                                                              mvarDataSource.ID, _
-                                                              mvarServerName, mvarDatabaseName, _
-                                                              mvarCubeName, _
-                                                              mvarCube.GetDescription().ToString(), _
-                                                              Me.txtOwner.Text, _
-                                                              Me.txtDesc.Text)
-                    End If
-                Else
-                    MyDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                                          mvarDSName, _
-                                                          mvarDataSource.ID, _
-                                                          mvarServerName, mvarDatabaseName, _
-                                                          mvarCubeName, _
-                                                          mvarCube.GetDescription().ToString())
-                End If
+                MyDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
+                                                      mvarDSName, _
+                                                      mvarDataSource.DataSourceID, _
+                                                      mvarServerName, mvarDatabaseName, _
+                                                      mvarCubeName, _
+                                                      mvarCube.Description.ToString())
 
                 'Get owner Add extra info needed for deployment
-                If MyDataSource IsNot Nothing Then MyDataSource.AddInfoDeployment("MSOLAP")
+                If MyDataSource IsNot Nothing Then MyDataSource.Type = Cydalio.Solutions.DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER
 
                 'Now we have connection update the DB with the new (or added) DataSource
                 MyUpdateError = Nothing
@@ -83,7 +59,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
                 'Populate datasource created/modified
                 '****************************************************
                 mvarDataSource = MyDataSource
-                mvarDataSource.Refresh()
+                mvarDataSource.Changed()
 
             Else
                 Me.mvarDataSource = Nothing
@@ -95,32 +71,17 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
                 If mvarCube Is Nothing Then Exit Sub
 
                 ' When no name was set beforehand, the text box supplies it.
-                If Cydalio.Common.Strings.StringsClient.IsBlankString(Me.mvarDSName) Then
-                    Me.mvarDSName = Me.txtName.Text
+                If String.IsNullOrWhiteSpace(Me.mvarDSName) Then
+                    Me.mvarDSName = Me.txtDSName.Text
                 End If
 
-                If Me.chkDetails.Checked Then
-                    If Me.chkDefaults.Checked Then
-                        Me.mvarDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                          Me.mvarDSName, _
-                                          Me.mvarServerName, mvarDatabaseName, _
-                                          Me.mvarCubeName, mvarCube.GetDescription().ToString())
-                    Else
-                        Me.mvarDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                          Me.mvarDSName, _
-                                          Me.mvarServerName, mvarDatabaseName, _
-                                          Me.mvarCubeName, mvarCube.GetDescription().ToString(), Me.txtOwner.Text, _
-                                          Me.txtDesc.Text)
-                    End If
-                Else
-                    Me.mvarDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
-                                      Me.mvarDSName, _
-                                      Me.mvarServerName, mvarDatabaseName, _
-                                      Me.mvarCubeName, mvarCube.GetDescription().ToString())
-                End If
+                Me.mvarDataSource = New Cydalio.Solutions.DataSource(Me.DataSourceClient, _
+                                  Me.mvarDSName, _
+                                  Me.mvarServerName, mvarDatabaseName, _
+                                  Me.mvarCubeName, mvarCube.Description.ToString())
 
                 'Get owner Add extra info needed for deployment
-                If Me.mvarDataSource IsNot Nothing Then Me.mvarDataSource.AddInfoDeployment("MSOLAP")
+                If Me.mvarDataSource IsNot Nothing Then Me.mvarDataSource.Type = Cydalio.Solutions.DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER
 
                 'Now we have connection update the DB with the new (or added) DataSource
                 MyRegisterError = Nothing
@@ -149,33 +110,33 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
 
         Me.Close()
     End Sub
-    Private Sub CboServers_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub CboServers_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CboServers.TextChanged
         If mvarFirstPass Then Exit Sub
-        Me.ValidateControls()
+        Me.UpdateButtonStatus()
     End Sub
-    Private Sub OnCubeNameTextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnCubeNameTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtCubeName.TextChanged
         If mvarFirstPass Then Exit Sub
         ' These cached names, not the text boxes, are what the OK handler passes to the data
         ' source.
         Me.mvarCubeName = Me.txtCubeName.Text
-        Me.ValidateControls()
+        Me.UpdateButtonStatus()
     End Sub
-    Private Sub OnDatabaseNameTextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnDatabaseNameTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtDatabaseName.TextChanged
         If mvarFirstPass Then Exit Sub
         Me.mvarDatabaseName = Me.txtDatabaseName.Text
-        Me.ValidateControls()
+        Me.UpdateButtonStatus()
     End Sub
-    Private Sub cboServers_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub cboServers_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CboServers.SelectedIndexChanged
         If mvarFirstPass Then Exit Sub
         If Me.cboServers.SelectedIndex >= 0 Then
             ' Select Case True takes the first case that is True, so the two browse positions are
             ' checked before the blank-text case.
             Select Case True
                 Case Me.cboServers.SelectedIndex = Me.cboServers.Items.Count - 2
-                    Me.BrowseServers()
+                    Me.OnSelectServer()
                 Case Me.cboServers.SelectedIndex = Me.cboServers.Items.Count - 1
-                    Me.BrowseCubeFiles()
-                Case Not Cydalio.Common.Strings.StringsClient.IsBlankString(Me.cboServers.Text)
+                    Me.OnSelectLocalCube()
+                Case Not String.IsNullOrWhiteSpace(Me.cboServers.Text)
             End Select
         End If
     End Sub
@@ -194,7 +155,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
 
         If Me.DataSourceClient IsNot Nothing AndAlso Me.DataSourceClient.DataSources.Count > 0 Then
             For Each MyDataSource As Cydalio.Solutions.DataSource In Me.DataSourceClient.DataSources
-                MyValue.Add(MyDataSource.Server)
+                MyValue.Add(MyDataSource.ServerName)
             Next
         End If
 
@@ -202,7 +163,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
         ' index 0 can always be selected.
         MyValue.Add("LOCALHOST")
 
-        If Not Cydalio.Common.Strings.StringsClient.IsBlankString(MyServerName) Then
+        If Not String.IsNullOrWhiteSpace(MyServerName) Then
             MyValue.Add(MyServerName)
         End If
 
@@ -224,7 +185,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
 
         ' An existing data source shows its own server; otherwise LOCALHOST is the default text.
         If mvarDataSource IsNot Nothing Then
-            Me.cboServers.Text = mvarDataSource.Server
+            Me.cboServers.Text = mvarDataSource.ServerName
         Else
             Me.cboServers.Text = "LOCALHOST"
         End If
@@ -232,7 +193,7 @@ Partial Public Class DialogCubeConnection : Inherits C1.Win.C1Ribbon.C1RibbonFor
         mvarFirstPass = False
         ' The handlers were suppressed during the rebuild, so the controls are validated once
         ' here.
-        Me.ValidateControls()
+        Me.UpdateButtonStatus()
     End Sub
 
 End Class

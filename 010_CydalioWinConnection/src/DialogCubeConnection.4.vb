@@ -28,11 +28,11 @@ Partial Public Class DialogCubeConnection
         If MyOK Then
             ' With a domain, the full name is "DOMAIN\server". mvarServerName always keeps the
             ' bare server name.
-            bOK = (MyDlg.Domain <> "")
+            bOK = (MyDlg.DomainName <> "")
             If bOK Then
-                mvarServerFullName = MyDlg.Domain & "\" & MyDlg.ServerName
-                mvarDomainName = MyDlg.Domain
-                MyServer = MyDlg.Domain & "\" & MyDlg.ServerName
+                mvarServerFullName = MyDlg.DomainName & "\" & MyDlg.ServerName
+                mvarDomainName = MyDlg.DomainName
+                MyServer = MyDlg.DomainName & "\" & MyDlg.ServerName
             Else
                 mvarDomainName = ""
                 mvarServerFullName = MyDlg.ServerName
@@ -41,12 +41,12 @@ Partial Public Class DialogCubeConnection
 
             mvarServerName = MyDlg.ServerName
             InitialiseServers(mvarServerName)
-            cmbServers.Text = mvarServerName
+            CboServers.Text = mvarServerName
         Else
             ' On cancel, the first entry is reselected if the list has one.
-            bOK = (cmbServers.SelectedIndex >= 0)
+            bOK = (CboServers.SelectedIndex >= 0)
             If bOK Then
-                cmbServers.SelectedIndex = 0
+                CboServers.SelectedIndex = 0
             End If
         End If
 
@@ -76,11 +76,11 @@ Partial Public Class DialogCubeConnection
             If MyOK Then
                 mvarServerName = myFile
                 Call InitialiseServers(mvarServerName)
-                cmbServers.Text = myFile
+                CboServers.Text = myFile
             Else
-                MyOK = (cmbServers.SelectedIndex >= 0)
+                MyOK = (CboServers.SelectedIndex >= 0)
                 If MyOK Then
-                    cmbServers.SelectedIndex = 0
+                    CboServers.SelectedIndex = 0
                 End If
             End If
         Finally
@@ -104,17 +104,17 @@ Partial Public Class DialogCubeConnection
             txtDSName.Text = mvarCube.Name & "(" & mvarCube.Database.Name & "." & mvarCube.Server.Name & ")"
         End If
 
-        btnOK.Enabled = False
+        ButtonOK.Enabled = False
         ' The domain is cleared and the server name is taken from the combo text, so the values
         ' set by OnSelectServer are replaced on every status update.
         mvarDomainName = ""
-        mvarServerName = cmbServers.Text
+        mvarServerName = CboServers.Text
 
-        mvarButtonStatus = (cmbServers.Text.Length > 0)
-        btnSelectCube.Enabled = mvarButtonStatus
+        mvarButtonStatus = (CboServers.Text.Length > 0)
+        ButtonConnect.Enabled = mvarButtonStatus
 
-        mvarButtonStatus = mvarButtonStatus AndAlso (txtCube.Text.Length > 0)
-        mvarButtonStatus = mvarButtonStatus AndAlso (txtDatabase.Text.Length > 0)
+        mvarButtonStatus = mvarButtonStatus AndAlso (txtCubeName.Text.Length > 0)
+        mvarButtonStatus = mvarButtonStatus AndAlso (txtDatabaseName.Text.Length > 0)
         mvarButtonStatus = mvarButtonStatus AndAlso (txtDSName.Text.Length > 0)
 
         ' The cube must match the entries only in online mode. Offline, non-empty server, cube,
@@ -124,13 +124,13 @@ Partial Public Class DialogCubeConnection
             ' AndAlso stops here when no cube is loaded, so mvarCube is never read while it is
             ' Nothing.
             mvarButtonStatus = mvarButtonStatus AndAlso (mvarCube IsNot Nothing)
-            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Name, txtCube.Text)
-            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Database.Name, txtDatabase.Text)
+            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Name, txtCubeName.Text)
+            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Database.Name, txtDatabaseName.Text)
             ' This is an exact, case-sensitive comparison, so "srv" does not match "Srv".
-            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Server.Name, cmbServers.Text)
+            mvarButtonStatus = mvarButtonStatus AndAlso String.Equals(mvarCube.Server.Name, CboServers.Text)
         End If
 
-        btnOK.Enabled = mvarButtonStatus
+        ButtonOK.Enabled = mvarButtonStatus
 
     End Sub
 
@@ -183,7 +183,7 @@ Partial Public Class DialogCubeConnection
 #Region "Event Trigger"
 
 
-    Private Sub txtDSName_TextChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDSName_TextChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles txtDSName.TextChanged
         ' Changes are ignored while mvarFirstPass is set.
         If mvarFirstPass Then
             Exit Sub
@@ -195,7 +195,7 @@ Partial Public Class DialogCubeConnection
     End Sub
 
 
-    Private Sub OnChkIntegratedSecurity(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnChkIntegratedSecurity(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ChkIntegratedSecurity.CheckedChanged
         Dim bOK As Boolean
 
         bOK = mvarFirstPass
@@ -205,24 +205,23 @@ Partial Public Class DialogCubeConnection
 
         bOK = chkIntegratedSecurity.Checked
         If bOK Then
-            txtUser.Enabled = True
-            txtPassword.Enabled = True
+            TextBoxUsername.Enabled = True
+            TextBoxPassword.Enabled = True
         Else
-            txtUser.Enabled = False
-            txtPassword.Enabled = False
+            TextBoxUsername.Enabled = False
+            TextBoxPassword.Enabled = False
             ' A name the user typed is kept. Only a blank field gets the current Windows user.
-            bOK = (Trim(Me.txtUser.Text) = "")
+            bOK = (Trim(Me.TextBoxUsername.Text) = "")
             If bOK Then
-                txtUser.Text = GetUserName()
+                TextBoxUsername.Text = GetUserName()
             End If
-            txtUser.Refresh()
         End If
 
         UpdateButtonStatus()
 
     End Sub
 
-    Private Sub OnButtonSelectCube(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonSelectCube(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonConnect.Click
         Dim NewDataSource As Cydalio.Connectors.Olap.Server
         Dim mvarNewServer As Boolean
 
@@ -234,18 +233,18 @@ Partial Public Class DialogCubeConnection
 
         Me.Cursor = Cursors.WaitCursor
         ' The lists are cleared before the query so entries from an earlier server never remain.
-        cmbDatabases.Items.Clear()
-        cmbCubes.Items.Clear()
-        cmbDatabases.Text = String.Empty
-        cmbCubes.Text = String.Empty
+        cboDatabases.Items.Clear()
+        cboCubes.Items.Clear()
+        cboDatabases.Text = String.Empty
+        cboCubes.Text = String.Empty
 
         Try
             Dim ErrValue As ApplicationError = Nothing
 
-            NewDataSource = mvarDataSourceClient.OlapConnector.GetServer(mvarServerName, ErrValue, True)
+            NewDataSource = mvarDataSourceClient.OlapClient.Server(mvarServerName, ErrValue, True)
             ' Cubes are listed only when the server returns at least one database.
             If (NewDataSource IsNot Nothing) AndAlso (NewDataSource.Databases.Count > 0) Then
-                Call ListCubesFromServer(NewDataSource)
+                Call InitialiseDatabases(NewDataSource)
 
             End If
 

@@ -34,7 +34,7 @@ Partial Public Class DialogCubeConnection
         MyDatabase = TryCast(Myoption.Tag, Cydalio.Connectors.Olap.Database)
 
         If MyDatabase IsNot Nothing Then
-            Me.Databases.Text = Myoption.Text
+            Me.cboDatabases.Text = Myoption.Text
             InitialiseCube(MyDatabase)
         End If
 
@@ -45,18 +45,18 @@ Partial Public Class DialogCubeConnection
 
             If MyCube IsNot Nothing Then
                 Me.mvarCube = MyCube
-                Me.Cubes.Text = Myoption.Text
+                Me.cboCubes.Text = Myoption.Text
             End If
         End If
 
         ' The labels change only when a cube was picked; picking a database leaves them as they
         ' were.
         If Me.mvarCube IsNot Nothing Then
-            Me.lblDatabase.Text = mvarCube.Database.ToString
-            Me.lblCube.Text = mvarCube.ToString
+            Me.GHDatabase.Text = mvarCube.Database.ToString
+            Me.GHCube.Text = mvarCube.ToString
         End If
 
-        UpdateControls()
+        UpdateButtonStatus()
     End Sub
 
     'Create an option for each database
@@ -65,10 +65,10 @@ Partial Public Class DialogCubeConnection
 
         ' Both lists are cleared before the checks below, so they stay empty when there is no
         ' connected server or no database.
-        Me.Databases.Items.Clear()
-        Me.Cubes.Items.Clear()
-        Me.Databases.Text = String.Empty
-        Me.Cubes.Text = String.Empty
+        Me.cboDatabases.Items.Clear()
+        Me.cboCubes.Items.Clear()
+        Me.cboDatabases.Text = String.Empty
+        Me.cboCubes.Text = String.Empty
 
         Try
 
@@ -88,12 +88,12 @@ Partial Public Class DialogCubeConnection
                 myOption.Tag = MyDatabase
                 AddHandler myOption.CheckedChanged, AddressOf OnDatabaseCubeChanged
 
-                Me.Databases.Items.Add(myOption)
+                Me.cboDatabases.Items.Add(myOption)
 
                 ' The first database is chosen and its handler called directly, so its cubes load
                 ' without the user clicking.
-                If Me.Databases.Items.Count = 1 Then
-                    Me.Databases.SelectedIndex = 0
+                If Me.cboDatabases.Items.Count = 1 Then
+                    Me.cboDatabases.SelectedIndex = 0
                     OnDatabaseCubeChanged(myOption, EventArgs.Empty)
                 End If
 
@@ -105,17 +105,17 @@ Partial Public Class DialogCubeConnection
     End Sub
 
     Private Sub InitialiseCube(MyDatabase As Cydalio.Connectors.Olap.Database)
-        Me.Cubes.Items.Clear()
-        Me.Cubes.Text = String.Empty
+        Me.cboCubes.Items.Clear()
+        Me.cboCubes.Text = String.Empty
 
         Try
             ' This relies on the enum order: 2005 gets the cube and perspective list, later types
             ' get the three groups, earlier types get no cubes.
-            Dim myServerType As OlapServerType = MyDatabase.OlapServer.ServerType
+            Dim myServerType As OlapServerType = MyDatabase.Server.ServerType
 
-            If myServerType = OlapServerType.AnalysisServices2005 Then
+            If myServerType = OlapServerType.MSOLAPServer_2005 Then
                 AddCubes90(MyDatabase)
-            ElseIf myServerType > OlapServerType.AnalysisServices2005 Then
+            ElseIf myServerType > OlapServerType.MSOLAPServer_2005 Then
                 AddCubes(MyDatabase)
             End If
         Catch ex As Exception
@@ -135,7 +135,7 @@ Partial Public Class DialogCubeConnection
         Dim MemoryCube As Cube
         Dim MemoryCubeoption As InputOption
 
-        Me.Cubes.Items.Clear()
+        Me.cboCubes.Items.Clear()
 
         ' A group header is added only when its group has cubes; the order is standard, virtual,
         ' then memory.
@@ -143,13 +143,13 @@ Partial Public Class DialogCubeConnection
             '# 1.Standard Cubes
             CubeGroupHeader = New InputGroupHeader
             CubeGroupHeader.Text = "Standard Cubes"
-            Me.Cubes.Items.Add(CubeGroupHeader)
+            Me.cboCubes.Items.Add(CubeGroupHeader)
             For Each StandardCube In MyDatabase.StandardCubes
                 CubeOption = New InputOption
                 CubeOption.Text = StandardCube.ToString
                 CubeOption.Tag = StandardCube
                 AddHandler CubeOption.CheckedChanged, AddressOf OnDatabaseCubeChanged
-                Me.Cubes.Items.Add(CubeOption)
+                Me.cboCubes.Items.Add(CubeOption)
             Next
         End If
         '# 2.Virtual Cubes
@@ -157,13 +157,13 @@ Partial Public Class DialogCubeConnection
             'ADD a virtual cube header
             VirtualCubeGroupHeader = New InputGroupHeader
             VirtualCubeGroupHeader.Text = "Virtual Cubes"
-            Me.Cubes.Items.Add(VirtualCubeGroupHeader)
+            Me.cboCubes.Items.Add(VirtualCubeGroupHeader)
             For Each VirtualCube In MyDatabase.VirtualCubes
                 VirtualCubeOption = New InputOption
                 VirtualCubeOption.Text = VirtualCube.ToString
                 VirtualCubeOption.Tag = VirtualCube
                 AddHandler VirtualCubeOption.CheckedChanged, AddressOf OnDatabaseCubeChanged
-                Me.Cubes.Items.Add(VirtualCubeOption)
+                Me.cboCubes.Items.Add(VirtualCubeOption)
             Next
         End If
         '# 3.Memorycubes
@@ -171,14 +171,14 @@ Partial Public Class DialogCubeConnection
             '# ADD a memorycubeGroup
             MemoryCubeGroupHeader = New InputGroupHeader
             MemoryCubeGroupHeader.Text = "Memory Cubes"
-            Me.Cubes.Items.Add(MemoryCubeGroupHeader)
+            Me.cboCubes.Items.Add(MemoryCubeGroupHeader)
             '# ADD MEMORY CUBES
             For Each MemoryCube In MyDatabase.MemoryCubes
                 MemoryCubeoption = New InputOption
                 MemoryCubeoption.Text = MemoryCube.ToString
                 MemoryCubeoption.Tag = MemoryCube
                 AddHandler MemoryCubeoption.CheckedChanged, AddressOf OnDatabaseCubeChanged
-                Me.Cubes.Items.Add(MemoryCubeoption)
+                Me.cboCubes.Items.Add(MemoryCubeoption)
             Next
         End If
 
@@ -192,18 +192,18 @@ Partial Public Class DialogCubeConnection
         Dim MyPerspectiveOption As InputOption
         Dim MySimpleOption As InputOption
 
-        Me.Cubes.Items.Clear()
+        Me.cboCubes.Items.Clear()
 
         ' An empty database shows no header at all.
         If Not myDatabase.Cubes.Count > 0 Then Exit Sub
 
         CubeGroupHeader = New InputGroupHeader
         CubeGroupHeader.Text = "Cubes"
-        Me.Cubes.Items.Add(CubeGroupHeader)
+        Me.cboCubes.Items.Add(CubeGroupHeader)
 
         For Each MyCube In myDatabase.Cubes
-            ' Cubes that are not visible are never listed.
-            If MyCube.Visible Then
+            ' Cube (002) carries no visibility flag yet, so every cube of the database is listed.
+            If MyCube IsNot Nothing Then
                 If MyCube.IsPerspective Then
                     MyPerspectiveOption = New InputOption
                     ' The suffix only marks the text; the Tag is still the Cube, so the handler
@@ -211,13 +211,13 @@ Partial Public Class DialogCubeConnection
                     MyPerspectiveOption.Text = MyCube.ToString & " (Perspective)"
                     MyPerspectiveOption.Tag = MyCube
                     AddHandler MyPerspectiveOption.CheckedChanged, AddressOf OnDatabaseCubeChanged
-                    Me.Cubes.Items.Add(MyPerspectiveOption)
+                    Me.cboCubes.Items.Add(MyPerspectiveOption)
                 Else
                     MySimpleOption = New InputOption
                     MySimpleOption.Text = MyCube.ToString
                     MySimpleOption.Tag = MyCube
                     AddHandler MySimpleOption.CheckedChanged, AddressOf OnDatabaseCubeChanged
-                    Me.Cubes.Items.Add(MySimpleOption)
+                    Me.cboCubes.Items.Add(MySimpleOption)
                 End If
             End If
         Next

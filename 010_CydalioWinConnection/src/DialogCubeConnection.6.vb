@@ -2,7 +2,7 @@ Partial Class DialogCubeConnection
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
 
-    Private Sub DialogPopupCreateFile_KeyDown(ByVal MySender As Object, ByVal e As KeyEventArgs)
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal MySender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         Dim k As Keys = e.KeyCode
 
         If k = Keys.Enter Then

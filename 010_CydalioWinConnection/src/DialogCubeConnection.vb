@@ -53,4 +53,10 @@ Partial Public Class DialogCubeConnection
     Private mvarCube As Cube
     Private mvarDataSource As DataSource
     Private mvarIsEdit As Boolean
+
+    ' The designer has no online check box: it stays unchecked, so UpdateButtonStatus applies the
+    ' offline rule.
+    Private checkOnline As New C1.Win.C1InputPanel.InputCheckBox
+    Private ReadOnly ConnectButtonText As String = "Connect"
+    Friend C1SuperTooltip1 As New C1.Win.C1SuperTooltip.C1SuperTooltip
 End Class

@@ -517,6 +517,14 @@ Partial Public Class DialogSelectServer
     End Property
 
     ''' <summary>
+    ''' Shows the dialog modally and returns DialogOk once Accept or Cancel hides it.
+    ''' </summary>
+    Public Function Execute() As Boolean
+        Me.ShowDialog()
+        Return mvarDialogOk
+    End Function
+
+    ''' <summary>
     ''' Returns a name only when the selected node is tagged as a computer. Otherwise it returns an
     ''' empty string.
     ''' </summary>

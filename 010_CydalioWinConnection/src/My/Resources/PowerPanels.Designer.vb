@@ -86,5 +86,53 @@ Namespace My.Resources
                 Return ResourceManager.GetString("ELEMENT_SOLUTION", resourceCulture)
             End Get
         End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Title() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Title", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Labels_DataSource() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Labels_DataSource", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_Database() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_Database", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_DataSource() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_DataSource", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_Cube() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_Cube", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_DatabaseName() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_DatabaseName", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_CubeName() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_CubeName", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CubeConnect_Tooltips_DataSourceCombo() As String
+            Get
+                Return ResourceManager.GetString("CubeConnect_Tooltips_DataSourceCombo", resourceCulture)
+            End Get
+        End Property
     End Class
 End Namespace
