@@ -25,33 +25,33 @@ Partial Public Class FormSQLConnection
         ' Stays True while the fields below are filled and is cleared only just before
         ' UpdateControls, so anything reading it during setup sees True.
         Me.mvarFirstPass = True
-        Me.InitialiseControls()
+        Me.UpdateButtonStatus()
 
         ' CType throws InvalidCastException if Client is set but is not a DataSourceClient. A
         ' Nothing MyDataSource fails here, before any field is stored.
-        Me.mvarDataSourceClient = CType(MyDataSource.Client, DataSourceClient)
+        Me.mvarDataSourceClient = CType(MyDataSource.DataSourceClient, DataSourceClient)
         Me.mvarDataSource = MyDataSource
 
-        Me.txtDSName.Text = MyDataSource.DSName
-        Me.CboServers.Text = MyDataSource.Server
-        Me.CboDatabases.Text = MyDataSource.Database
+        Me.txtDSName.Text = MyDataSource.DisplayName
+        Me.CboServers.Text = MyDataSource.ServerName
+        Me.CboDatabases.Text = MyDataSource.DatabaseName
 
         ' This constructor always opens the dialog in edit mode, with mvarDSName left empty.
         mvarIsEdit = True
         Me.mvarDSName = String.Empty
 
         Me.SetImages(MyImageList)
-        Me.textBoxUserName.Text = Me.UserName
-        Me.txtDSNameVisibility = True
+        Me.textBoxUserName.Text = Me.GetUserName()
+        Me.txtDSName.Visible = True
 
-        Call Me.SetColorSchema(myColorSchema)
+        Me.ColorSchema = myColorSchema
 
         Me.InitialiseServers("")
 
         ' Initialize mvarFirstPass
         Me.mvarFirstPass = False
         ' Runs only after the flag is cleared.
-        Me.UpdateControls()
+        Me.UpdateButtonStatus()
 
     End Sub
 

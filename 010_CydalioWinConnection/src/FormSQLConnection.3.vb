@@ -24,20 +24,20 @@ Partial Public Class FormSQLConnection
         ' focused control does.
         AddHandler Me.KeyDown, New KeyEventHandler(AddressOf DialogPopupCreateFile_KeyDown)
 
-        Me.InitialiseControls()
+        Me.UpdateButtonStatus()
         ' Set before InitialiseLayout and InitialiseServers so events they raise return early. It
         ' is cleared only after the server list is loaded.
         Me.mvarFirstPass = True
-        Me.InitialiseLayout()
+        Me.SetLanguage()
 
         mvarDataSourceClient = MyDataSourceClient
         Me.mvarDataSource = Nothing
         Me.mvarIsEdit = False
         Me.mvarDSName = String.Empty
 
-        Me.InitialiseForm(MyImageList)
+        Me.SetImages(MyImageList)
 
-        Me.textUserName.Text = Me.DefaultUserName
+        Me.textBoxUserName.Text = Me.GetUserName()
         Me.KeyPreview = True
         Me.ColorSchema = myColorSchema
 
@@ -46,7 +46,7 @@ Partial Public Class FormSQLConnection
         Me.InitialiseServers("")
         Me.mvarFirstPass = False
 
-        Call Me.DrawDataSourceGrid()
+        Call Me.UpdateButtonStatus()
     End Sub
 
 #End Region
@@ -131,20 +131,20 @@ Partial Public Class FormSQLConnection
         ' Skips grid redraws raised while the constructor is still populating controls.
         If Me.mvarFirstPass = True Then Exit Sub
 
-        Call Me.DrawDataSourceGrid()
+        Call Me.UpdateButtonStatus()
 
 
     End Sub
 
 
     Private Sub OnButtonCancelClick(ByVal MySender As System.Object,
-                               ByVal e As System.EventArgs)
+                               ByVal e As System.EventArgs) Handles ButtonCancel.Click
         Me.mvarDialogOk = False
         Me.Close()
     End Sub
 
     Private Sub OnButtonOkClick(ByVal MySender As System.Object,
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles ButtonOK.Click
 
         Dim myFlag As Boolean
         Dim myDataSource As DataSource
@@ -164,7 +164,7 @@ Partial Public Class FormSQLConnection
                 If myFlag = True Then Exit Sub
 
                 ' In edit mode the source name is always taken from the server text box.
-                Me.mvarDSName = Me.textServerName.Text
+                Me.mvarDSName = Me.CboServers.Text
 
                 myFlag = String.IsNullOrEmpty(Me.mvarDSName)
                 If myFlag = True Then Exit Sub
@@ -173,15 +173,15 @@ Partial Public Class FormSQLConnection
                 myFlag = Not Me.CheckItemName(Me.mvarDSName)
                 If myFlag = True Then Exit Sub
 
-                myConnectionType = Me.GetConnectionType()
+                myConnectionType = DataSourceType.DS_MICROSOFT_SQL_SERVER
                 myDataSource = Nothing
 
-                myFlag = Me.checkIntegratedSecurity.Checked
+                myFlag = Me.RBIntegratedLogon.Checked
                 If myFlag = True Then
                     myDataSource = New DataSource(Me.mvarDataSourceClient,
                                                   Me.mvarDSName,
                                                   Me.mvarServerName,
-                                                  Me.ComboBoxSQLDatabase.Text,
+                                                  Me.CboDatabases.Text,
                                                   String.Empty,
                                                   myConnectionType)
                 Else
@@ -191,15 +191,14 @@ Partial Public Class FormSQLConnection
                                                   Me.mvarDatabaseName,
                                                   String.Empty,
                                                   myConnectionType,
-                                                  Me.textUserName.Text,
-                                                  Me.textPassword.Text)
+                                                  Me.textBoxUserName.Text,
+                                                  Me.textBoxPassword.Text)
                 End If
 
-                ' After construction the connection type is set to "MSSQL", replacing the value
-                ' from GetConnectionType.
+                ' After construction the type is set to "MSSQL".
                 myFlag = (myDataSource IsNot Nothing)
                 If myFlag = True Then
-                    myDataSource.ConnectionType = "MSSQL"
+                    myDataSource.Type = DataSourceType.DS_MICROSOFT_SQL_SERVER
                 End If
 
                 myApplicationError = Nothing
@@ -222,7 +221,7 @@ Partial Public Class FormSQLConnection
                     End If
 
                     MessageBox.Show(Me,
-                        myApplicationError.GetDescription,
+                        myApplicationError.Description,
                         "Error editing Data Source",
                         MessageBoxButtons.OK,
                       MessageBoxIcon.Error)
@@ -234,7 +233,7 @@ Partial Public Class FormSQLConnection
                 ' Only after a successful update does the DataSource property return the new
                 ' source. Refresh is then called on it.
                 Me.mvarDataSource = myDataSource
-                Call Me.mvarDataSource.Refresh()
+                Call Me.mvarDataSource.Changed()
 
             Else
 
@@ -248,22 +247,22 @@ Partial Public Class FormSQLConnection
 
                 myFlag = String.IsNullOrEmpty(Me.mvarDSName)
                 If myFlag = True Then
-                    Me.mvarDSName = Me.textServerName.Text
+                    Me.mvarDSName = Me.CboServers.Text
                 End If
 
-                myNewConnectionType = Me.GetConnectionType()
+                myNewConnectionType = DataSourceType.DS_MICROSOFT_SQL_SERVER
 
                 ' If both the stored name and the server text are empty, nothing is created and
                 ' the dialog stays open.
                 myFlag = String.IsNullOrEmpty(Me.mvarDSName)
                 If myFlag = True Then Exit Sub
 
-                myFlag = Me.checkIntegratedSecurity.Checked
+                myFlag = Me.RBIntegratedLogon.Checked
                 If myFlag = True Then
                     Me.mvarDataSource = New DataSource(Me.mvarDataSourceClient,
                                                        Me.mvarDSName,
                                                        Me.mvarServerName,
-                                                       Me.ComboBoxSQLDatabase.Text,
+                                                       Me.CboDatabases.Text,
                                                        String.Empty,
                                                        myNewConnectionType)
                 Else
@@ -273,13 +272,13 @@ Partial Public Class FormSQLConnection
                                                        Me.mvarDatabaseName,
                                                        String.Empty,
                                                        myNewConnectionType,
-                                                       Me.textUserName.Text,
-                                                       Me.textPassword.Text)
+                                                       Me.textBoxUserName.Text,
+                                                       Me.textBoxPassword.Text)
                 End If
 
                 myFlag = (Me.mvarDataSource IsNot Nothing)
                 If myFlag = True Then
-                    Me.mvarDataSource.ConnectionType = "MSSQL"
+                    Me.mvarDataSource.Type = DataSourceType.DS_MICROSOFT_SQL_SERVER
                 End If
 
                 myApplicationErrorRegister = Nothing
@@ -298,7 +297,7 @@ Partial Public Class FormSQLConnection
                     End If
 
                     MessageBox.Show(Me,
-                        myApplicationErrorRegister.GetDescription,
+                        myApplicationErrorRegister.Description,
                         "Error creating Data Source",
                         MessageBoxButtons.OK,
                       MessageBoxIcon.Error)
@@ -316,11 +315,11 @@ Partial Public Class FormSQLConnection
     End Sub
 
     Private Sub OnButtonHelpClick(ByVal MySender As System.Object,
-                             ByVal e As System.EventArgs)
+                             ByVal e As System.EventArgs) Handles ButtonHelp.Click
 
     End Sub
 
-    Private Sub cboServers_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboServers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboServers.SelectedIndexChanged
 
         Dim myFlag1 As Boolean
 
@@ -332,16 +331,16 @@ Partial Public Class FormSQLConnection
 
         ' SelectedIndex is -1 when nothing is selected, for example while a server name is being
         ' typed.
-        myInitInd = Me.comboServers.SelectedIndex >= 0
+        myInitInd = Me.CboServers.SelectedIndex >= 0
 
         If myInitInd Then
 
             ' Only choosing the last entry in the server list starts RetrieveServerInfo. Other
             ' selections do nothing here.
-            myFlag1 = (Me.comboServers.SelectedIndex = (Me.comboServers.Items.Count - 1))
+            myFlag1 = (Me.CboServers.SelectedIndex = (Me.CboServers.Items.Count - 1))
 
             If myFlag1 = True Then
-                Me.RetrieveServerInfo()
+                Me.OnSelectServer()
             End If
 
         End If
@@ -353,11 +352,11 @@ Partial Public Class FormSQLConnection
     ''' <summary>
     ''' Typing a server name redraws the grid on every change, except during construction.
     ''' </summary>
-    Private Sub CboServers_TextChanged(sender As Object, e As EventArgs)
+    Private Sub CboServers_TextChanged(sender As Object, e As EventArgs) Handles CboServers.TextChanged
 
         If Me.mvarFirstPass = True Then Exit Sub
 
-        Call Me.DrawDataSourceGrid()
+        Call Me.UpdateButtonStatus()
 
     End Sub
 

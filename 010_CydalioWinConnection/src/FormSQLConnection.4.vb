@@ -29,11 +29,11 @@ Partial Public Class FormSQLConnection
 		' nor re-evaluates the buttons.
 		mvarFirstPass = True
 
-		Me.C1RibbonItemServer.Items.Clear()
+		Me.CboServers.Items.Clear()
 
-		If Not Me.DataSource Is Nothing AndAlso Me.DataSource.Children.Count > 0 Then
-			For Each udtDS In Me.DataSource.Children
-				MyString.Add(udtDS.Name)
+		If Not Me.DataSource Is Nothing AndAlso Me.DataSourceClient.DataSources.Count > 0 Then
+			For Each udtDS In Me.DataSourceClient.DataSources
+				MyString.Add(udtDS.ServerName)
 			Next
 		End If
 
@@ -49,16 +49,16 @@ Partial Public Class FormSQLConnection
 
 		If MyString.Count > 0 Then
 			For Each strItemName In MyString
-				Me.C1RibbonItemServer.Items.Add(New InputOption(strItemName))
+				Me.CboServers.Items.Add(New InputOption(strItemName))
 			Next
 		End If
 
-		Me.C1RibbonItemServer.SelectedIndex = 0
+		Me.CboServers.SelectedIndex = 0
 
 		If Not mvarDataSource Is Nothing Then
-			Me.C1RibbonItemServer.Text = mvarDataSource.Name
+			Me.CboServers.Text = mvarDataSource.ServerName
 		Else
-			Me.C1RibbonItemServer.Text = "LOCALHOST"
+			Me.CboServers.Text = "LOCALHOST"
 		End If
 
 		mvarFirstPass = False
@@ -73,10 +73,10 @@ Partial Public Class FormSQLConnection
 		Dim strServer As String = String.Empty
 		Dim blnReload As Boolean
 
-		mdlDialogSelectServer = New DialogSelectServer(Me.MDI)
+		mdlDialogSelectServer = New DialogSelectServer(Me.ColorSchema)
 
-		Call mdlDialogSelectServer.BindEvents(Me)
-		blnReload = mdlDialogSelectServer.Load()
+		mdlDialogSelectServer.Owner = Me
+		blnReload = mdlDialogSelectServer.Execute()
 
 		If blnReload Then
 
@@ -96,11 +96,11 @@ Partial Public Class FormSQLConnection
 			' chosen server must be set after it.
 			Call InitialiseServers(mvarServerName)
 
-			Me.C1RibbonItemServer.Text = mvarServerName
+			Me.CboServers.Text = mvarServerName
 		Else
 			' When browsing is cancelled, the selection returns to the first entry.
-			If Me.C1RibbonItemServer.SelectedIndex >= 0 Then
-				Me.C1RibbonItemServer.SelectedIndex = 0
+			If Me.CboServers.SelectedIndex >= 0 Then
+				Me.CboServers.SelectedIndex = 0
 			End If
 		End If
 
@@ -117,40 +117,40 @@ Partial Public Class FormSQLConnection
 
 		Dim blnResult As Boolean
 
-		Me.btnOK.Enabled = False
+		Me.ButtonOK.Enabled = False
 
 		' Each call clears the domain and takes the server name from the current text.
 		mvarDomainName = ""
-		mvarServerName = Me.C1RibbonItemServer.Text
+		mvarServerName = Me.CboServers.Text
 
-		blnResult = Me.C1RibbonItemServer.Text.Length > 0
-		Me.AdviseServer.Enabled = blnResult
+		blnResult = Me.CboServers.Text.Length > 0
+		Me.ButtonSelectDatabase.Enabled = blnResult
 
-		blnResult = blnResult AndAlso (Me.C1RibbonItemDBs.Text.Length > 0)
+		blnResult = blnResult AndAlso (Me.CboDatabases.Text.Length > 0)
 		blnResult = blnResult AndAlso (Me.txtDSName.Text.Length > 0)
 
 		' User name and password are required only for SQL Server sign-in.
-		If Me.optSQLServerAuthentication.Checked Then
-			blnResult = blnResult AndAlso (Me.txtUserName.Text.Length > 0)
-			blnResult = blnResult AndAlso (Me.txtPassword.Text.Length > 0)
+		If Me.RBStandardLogon.Checked Then
+			blnResult = blnResult AndAlso (Me.textBoxUserName.Text.Length > 0)
+			blnResult = blnResult AndAlso (Me.textBoxPassword.Text.Length > 0)
 		End If
 
 		' If neither option is checked, the credential controls keep their current state.
 		Select Case True
-			Case Me.optWindowsAuthentication.Checked
-				Me.txtUserName.Enabled = False
-				Me.txtPassword.Enabled = False
-				Me.lblUserName.Enabled = False
-				Me.lblPassword.Enabled = False
+			Case Me.RBIntegratedLogon.Checked
+				Me.textBoxUserName.Enabled = False
+				Me.textBoxPassword.Enabled = False
+				Me.LabelUsername.Enabled = False
+				Me.LabelPassword.Enabled = False
 
-			Case Me.optSQLServerAuthentication.Checked
-				Me.lblUserName.Enabled = True
-				Me.lblPassword.Enabled = True
-				Me.txtUserName.Enabled = True
-				Me.txtPassword.Enabled = True
+			Case Me.RBStandardLogon.Checked
+				Me.LabelUsername.Enabled = True
+				Me.LabelPassword.Enabled = True
+				Me.textBoxUserName.Enabled = True
+				Me.textBoxPassword.Enabled = True
 		End Select
 
-		Me.btnOK.Enabled = blnResult
+		Me.ButtonOK.Enabled = blnResult
 
 	End Sub
 
@@ -203,7 +203,7 @@ Partial Public Class FormSQLConnection
 
 	End Function
 
-	Private Sub txtDSName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub txtDSName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDSName.TextChanged
 
 		If Not mvarFirstPass Then
 			mvarDSName = Me.txtDSName.Text
@@ -217,27 +217,27 @@ Partial Public Class FormSQLConnection
 		Dim sglConnectionString As SqlConnectionStringBuilder
 
 		' An empty string is returned when the server or the database is blank.
-		If String.IsNullOrEmpty(Me.C1RibbonItemServer.Text) Then
+		If String.IsNullOrEmpty(Me.CboServers.Text) Then
 			GetConnectionString = String.Empty
-		ElseIf String.IsNullOrEmpty(Me.C1RibbonItemDBs.Text) Then
+		ElseIf String.IsNullOrEmpty(Me.CboDatabases.Text) Then
 			GetConnectionString = String.Empty
 		Else
 			sglConnectionString = New SqlConnectionStringBuilder
 
 			With sglConnectionString
-				.DataSource = Me.C1RibbonItemServer.Text
-				.InitialCatalog = Me.C1RibbonItemDBs.Text
+				.DataSource = Me.CboServers.Text
+				.InitialCatalog = Me.CboDatabases.Text
 
 				' With Windows sign-in, server "LOCALHOST" and database "Sales" give "Data
 				' Source=LOCALHOST;Initial Catalog=Sales;Integrated Security=True". If neither
 				' option is checked, no credentials are added.
 				Select Case True
-					Case Me.optWindowsAuthentication.Checked
+					Case Me.RBIntegratedLogon.Checked
 						.IntegratedSecurity = True
 
-					Case Me.optSQLServerAuthentication.Checked
-						.UserID = Me.txtUserName.Text
-						.Password = Me.txtPassword.Text
+					Case Me.RBStandardLogon.Checked
+						.UserID = Me.textBoxUserName.Text
+						.Password = Me.textBoxPassword.Text
 				End Select
 			End With
 

@@ -9,7 +9,7 @@ Partial Public Class FormSQLConnection
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IColorSchema
 
-    Private Sub OnButtonSelectDatabase(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonSelectDatabase(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelectDatabase.Click
         Dim builder As SqlConnectionStringBuilder
         Dim row As DataRow
 
@@ -55,34 +55,34 @@ Partial Public Class FormSQLConnection
     End Sub
 
     Private Sub CboDatabases_SelectedIndexChanged(ByVal sender As Object, _
-                                                  ByVal e As EventArgs)
+                                                  ByVal e As EventArgs) Handles CboDatabases.SelectedIndexChanged
         ' Changes made while the form is first being set up must not trigger ResetControls.
         If mvarFirstPass Then Return
 
-        ResetControls()
+        UpdateButtonStatus()
     End Sub
 
     Private Sub RBIntegratedLogon_CheckedChanged(ByVal sender As Object, _
-                                                 ByVal e As EventArgs)
+                                                 ByVal e As EventArgs) Handles RBIntegratedLogon.CheckedChanged
         If mvarFirstPass Then Return
 
-        ResetControls()
+        UpdateButtonStatus()
     End Sub
 
     Private Sub textBoxUserName_TextChanged(ByVal sender As Object, _
-                                            ByVal e As EventArgs)
+                                            ByVal e As EventArgs) Handles textBoxUserName.TextChanged
 
         If mvarFirstPass Then Return
 
-        ResetControls()
+        UpdateButtonStatus()
     End Sub
 
     Private Sub textBoxPassword_TextChanged(ByVal sender As Object, _
-                                            ByVal e As EventArgs)
+                                            ByVal e As EventArgs) Handles textBoxPassword.TextChanged
 
         If mvarFirstPass Then Return
 
-        ResetControls()
+        UpdateButtonStatus()
     End Sub
 
     Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)

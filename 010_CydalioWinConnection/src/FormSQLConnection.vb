@@ -58,4 +58,19 @@ Partial Public Class FormSQLConnection
     Private mvarIsEdit As Boolean
 #End Region
 
+    ''' <summary>
+    ''' Captions from PowerPanels.resx, in the language ConnectonCulture selects.
+    ''' </summary>
+    Private Sub SetLanguage()
+        Me.ButtonOK.Text = My.Resources.PowerPanels.ELEMENT_ACCEPT
+        Me.ButtonCancel.Text = My.Resources.PowerPanels.ELEMENT_CANCEL
+        Me.ButtonHelp.Text = My.Resources.PowerPanels.ELEMENT_HELP
+        Me.InputGroupHeader1.Text = My.Resources.PowerPanels.ELEMENT_SERVER
+        Me.InputGroupHeader2.Text = My.Resources.PowerPanels.ELEMENT_DATABASE
+    End Sub
+
+    Private Sub SetImages(ByVal MyImageList As ImageList)
+        Me.ImageList16 = MyImageList
+    End Sub
+
 End Class
