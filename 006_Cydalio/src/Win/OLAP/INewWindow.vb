@@ -3,8 +3,8 @@ Imports Cydalio.Solutions
 Namespace Win.OLAP
 Public Interface INewWindow
     ''' <summary>
-    ''' The Horizontal default is compiled into each call site that omits myDirection.
+    ''' The Vertical default, the one every implementing window declares, is compiled into each call site that omits myDirection.
     ''' </summary>
-    Function GetReportSheetTypes(MySolution As Solution, Optional myDirection As PanelDirection = PanelDirection.Horizontal) As ReportSheetTypes
+    Function GetReportSheetTypes(MySolution As Solution, Optional myDirection As PanelDirection = PanelDirection.Vertical) As ReportSheetTypes
 End Interface
 End Namespace
