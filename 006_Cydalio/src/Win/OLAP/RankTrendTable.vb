@@ -383,7 +383,7 @@ Namespace Win.OLAP
         ''' Builds the default layout of one sheet containing one group containing one panel, and
         ''' that panel hosts this same instance.
         ''' </summary>
-        Public Overridable Function GetReportSheetTypes(ByVal MySolution As Solution, Optional ByVal myDirection As PanelDirection = PanelDirection.Horizontal) As ReportSheetTypes Implements INewWindow.GetReportSheetTypes
+        Public Overridable Function GetReportSheetTypes(ByVal MySolution As Solution, Optional ByVal myDirection As PanelDirection = PanelDirection.Vertical) As ReportSheetTypes Implements INewWindow.GetReportSheetTypes
 
             ' myGroup contains 'Group 1' info                        
             Dim myGroup As ReportGroupType

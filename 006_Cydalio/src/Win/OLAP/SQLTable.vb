@@ -185,7 +185,7 @@ Namespace Win.OLAP
 
         Public Overridable Function GetReportSheetTypes( _
                                     ByVal MySolution As Cydalio.Solutions.Solution, _
-                                    Optional ByVal myDirection As Cydalio.Solutions.PanelDirection = Cydalio.Solutions.PanelDirection.Horizontal) As Cydalio.Solutions.ReportSheetTypes Implements INewWindow.GetReportSheetTypes
+                                    Optional ByVal myDirection As Cydalio.Solutions.PanelDirection = Cydalio.Solutions.PanelDirection.Vertical) As Cydalio.Solutions.ReportSheetTypes Implements INewWindow.GetReportSheetTypes
             Dim MyPanelType As Cydalio.Solutions.ReportPanelType
             Dim MyGroupType As Cydalio.Solutions.ReportGroupType
             Dim MySheetType As Cydalio.Solutions.ReportSheetType
