@@ -364,6 +364,7 @@ Namespace C1.Win.C1Command
         Public Event CollapseButtonClick As CancelEventHandler
         Private ReadOnly mButtons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
         Private mSelected As C1NavBarPanel
+        Private ReadOnly mToolTip As New ToolTip()
         Public Sub New()
             Dim header As New FlowLayoutPanel() With {.Dock = DockStyle.Top, .Height = 24, .FlowDirection = FlowDirection.RightToLeft}
             Dim closeButton As New Button() With {.Text = "x", .Width = 22, .Height = 20}
@@ -380,9 +381,10 @@ Namespace C1.Win.C1Command
             Dim p = TryCast(e.Control, C1NavBarPanel)
             If p Is Nothing Then Return
             p.Dock = DockStyle.Fill
-            Dim b As New Button() With {.Text = If(p.Text, p.Name), .Width = Width, .Tag = p}
+            Dim b As New Button() With {.Text = If(p.Text, p.Name), .Width = Width, .Tag = p, .TextImageRelation = TextImageRelation.ImageBeforeText}
             AddHandler b.Click, Sub(s, ev) SelectedPanel = p
             mButtons.Controls.Add(b)
+            p.Button.Attach(b, mToolTip)
             If mSelected Is Nothing Then SelectedPanel = p Else p.Visible = False
         End Sub
         Public Property SelectedPanel As C1NavBarPanel
@@ -439,12 +441,74 @@ Namespace C1.Win.C1Command
         Public Property VisualStyleBase As VisualStyle
     End Class
 
+    ''' <summary>A panel's button in the bar: what is set here shows on the bar's button once the panel has joined it.</summary>
     Public Class C1NavBarButton
+        Private mText As String
+        Private mToolTipText As String
+        Private mImage As Image
+        Private mSmallImage As Image
+        Private mVisible As Boolean = True
+        Private mControl As Button
+        Private mToolTip As ToolTip
+        Friend Sub Attach(control As Button, toolTip As ToolTip)
+            mControl = control
+            mToolTip = toolTip
+            Refresh()
+        End Sub
+        ''' <summary>The bar's button keeps the panel's text until a text is set; the small image fits its height best.</summary>
+        Private Sub Refresh()
+            If mControl Is Nothing Then Return
+            If mText IsNot Nothing Then mControl.Text = mText
+            mControl.Image = If(mSmallImage, mImage)
+            mControl.Visible = mVisible
+            mToolTip.SetToolTip(mControl, mToolTipText)
+        End Sub
         Public Property Text As String
+            Get
+                Return mText
+            End Get
+            Set(value As String)
+                mText = value
+                Refresh()
+            End Set
+        End Property
+        Public Property ToolTipText As String
+            Get
+                Return mToolTipText
+            End Get
+            Set(value As String)
+                mToolTipText = value
+                Refresh()
+            End Set
+        End Property
         Public Property Image As Image
+            Get
+                Return mImage
+            End Get
+            Set(value As Image)
+                mImage = value
+                Refresh()
+            End Set
+        End Property
         Public Property SmallImage As Image
+            Get
+                Return mSmallImage
+            End Get
+            Set(value As Image)
+                mSmallImage = value
+                Refresh()
+            End Set
+        End Property
         Public Property ImageTransparentColor As Color
-        Public Property Visible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                Refresh()
+            End Set
+        End Property
     End Class
 
     Public Class C1NavBarPanel

@@ -421,6 +421,8 @@ Namespace C1.C1Preview
 
         Public Event DocumentStarting As EventHandler
         Public Event LongOperation As LongOperationEventHandler
+        ''' <summary>Raised by Generate: its handlers render the document's content.</summary>
+        Public Event GenerateDocument As EventHandler
 
         Public Property PageLayout As PageLayout
             Get
@@ -452,7 +454,10 @@ Namespace C1.C1Preview
         Public Sub Generate()
             Dim wasGenerating = mGenerating
             mGenerating = True
+            ' content made by a GenerateDocument handler is made afresh each time
+            If GenerateDocumentEvent IsNot Nothing Then Body.Children.Clear()
             RaiseEvent DocumentStarting(Me, EventArgs.Empty)
+            RaiseEvent GenerateDocument(Me, EventArgs.Empty)
             mGenerating = wasGenerating
             Paginate()
         End Sub

@@ -188,7 +188,15 @@ Namespace C1.Win.C1Ribbon
                 Else
                     AddHandler item.Click, Sub(s, e) OnClick(e)
                 End If
+                AddHandler item.MouseLeave, Sub(s, e) OnMouseLeave(e)
             End If
+        End Sub
+
+        Public Event MouseLeave As EventHandler
+
+        ''' <summary>Called when the pointer leaves the item's strip item.</summary>
+        Protected Overridable Sub OnMouseLeave(e As EventArgs)
+            RaiseEvent MouseLeave(Me, e)
         End Sub
 
         Public Sub New()
