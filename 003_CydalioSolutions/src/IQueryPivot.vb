@@ -30,4 +30,12 @@ Public Interface IQueryPivot
     Property UseServerFormatting() As Boolean
     Property ShowIndentInRows() As Boolean
 
+    ReadOnly Property Query() As IPivotCommand
+    ReadOnly Property QueryType As QueryTypeEnum
+    Property QueryUsageMode As QueryUsageMode
+    ReadOnly Property CommandText As String
+    ReadOnly Property PivotParameters() As PivotParameters
+    Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean
+    Sub ExecuteParameters()
+
 End Interface

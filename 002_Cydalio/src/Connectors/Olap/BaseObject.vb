@@ -22,6 +22,10 @@ Namespace Connectors.Olap
 
         Protected Sub New()
             MyBase.New()
+            Initialize()
+        End Sub
+
+        Protected Overridable Sub Initialize()
             mvarOlapProperties = New OlapProperties
             ' Each instance gets its ObjectID here. SetProperty is overridable, so a derived
             ' override runs before the derived constructor body.

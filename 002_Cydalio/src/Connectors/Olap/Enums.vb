@@ -460,6 +460,7 @@ Namespace Connectors.Olap
         Undefined = 0
         Server = 1
         UserDefined = 2
+        OnSlicer = 3
     End Enum
 
     ''' <summary>

@@ -54,6 +54,8 @@ Namespace Connectors.Olap
         IsLessThan = OperatorLess
         IsLessOrEqual = OperatorLessOrEqual
         IsNotEqual = OperatorDifferent
+        Between = OperatorBetween
+        NotBetween = OperatorOutside
     End Enum
 
     ''' <summary>

@@ -253,6 +253,7 @@ Public Enum PivotShowMode
     SparkLinesLeft
     SparkLinesTop
     SparkLinesBottom
+    D_Both
 
 End Enum
 
@@ -561,6 +562,10 @@ Public Enum PivotAxisIndex
     DataAxis = AxisIndexRow
     Slicer = AxisIndexFilter
     FilterAxis = AxisIndexFilter
+    Segmentation = 101
+    None = AxisIndexUndefined
+    NotOnAxis = AxisIndexUndefined
+    NotVisible = AxisIndexUndefined
 End Enum
 
 ''' <summary>
