@@ -66,23 +66,4 @@ Public Interface IQuery
 
 #End Region
 
-#Region "Panel"
-
-    Property Action() As Cydalio.Connectors.Olap.Action
-    ReadOnly Property PanelID() As String
-    ReadOnly Property SourcePanelID() As String
-    Property IsBusy As Boolean
-    ReadOnly Property RowCount() As Integer
-    ReadOnly Property ColumnCount() As Integer
-    ReadOnly Property FixedRowPivotRanges() As Cydalio.Olap.Data.PivotRanges
-    ReadOnly Property FixedColPivotRanges() As Cydalio.Olap.Data.PivotRanges
-    ReadOnly Property PivotGraphQueries() As PivotGraphQueries
-    Function BuildString() As String
-    Sub ParseString(ByVal MyString As String)
-    Sub ExecuteInternally()
-    Sub ExtractFilterInfo()
-    Sub PrepareDataLabels(ByVal MyShow As Boolean)
-
-#End Region
-
 End Interface
