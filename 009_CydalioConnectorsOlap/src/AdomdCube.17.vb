@@ -13,7 +13,7 @@ Partial Public Class AdomdCube
         Try
 
             ' With no members loaded, an empty collection is returned and no query is run.
-            If Me.Members.Count <= 0 Then
+            If Me.CachedMembers.Count <= 0 Then
 
                 Return OurOutput
 
@@ -23,10 +23,10 @@ Partial Public Class AdomdCube
 
                     ' The connection string is loaded only when it is still empty, and it is then
                     ' reused by later calls.
-                    If Me.ConnectionInstance.ConnectionString = "" Then
-                        Me.ConnectionInstance.LoadConnectionString()
+                    If Me.Database.ConnectionString = "" Then
+                        Me.Database.SetCurrentDatabaseConnectString()
                     End If
-                    MyConnection.ConnectionString = Me.ConnectionInstance.ConnectionString
+                    MyConnection.ConnectionString = Me.Database.ConnectionString
                     MyConnection.Open()
                     If MyConnection.State = Data.ConnectionState.Open Then
 
@@ -124,10 +124,10 @@ Partial Public Class AdomdCube
 
             MyConnection = New AdomdConnection
 
-            If Me.ConnectionInstance.ConnectionString = "" Then
-                Me.ConnectionInstance.LoadConnectionString()
+            If Me.Database.ConnectionString = "" Then
+                Me.Database.SetCurrentDatabaseConnectString()
             End If
-            MyConnection.ConnectionString = Me.ConnectionInstance.ConnectionString
+            MyConnection.ConnectionString = Me.Database.ConnectionString
 
             MyConnection.Open()
 
@@ -228,7 +228,7 @@ Partial Public Class AdomdCube
 
             MyApplicationError = Nothing
 
-            MyCellSet = Me.GetCellSet(MyMDX, MyApplicationError, New AdomdParameter("MemberUniqueName", MemberUniqueName))
+            MyCellSet = Me.GetCellSet(MyMDX, Nothing, New AdomdParameter("MemberUniqueName", MemberUniqueName), MyApplicationError)
 
             MyAxisFound = (MyCellSet IsNot Nothing)
 
@@ -245,7 +245,7 @@ Partial Public Class AdomdCube
                         MyLevel = Nothing
 
                         If MyMemberFirstChild IsNot Nothing Then
-                            MyLevel = CType(Me.Levels.Item(MyMemberFirstChild.LevelName), Level)
+                            MyLevel = Me.LevelFromUniqueName(MyMemberFirstChild.LevelName)
                         End If
 
                         ' When the member has no children, the member's own level is returned.
@@ -293,7 +293,7 @@ Partial Public Class AdomdCube
 
                                         MyLevel = Nothing
 
-                                        MyLevel = CType(Me.Levels.Item(MyCurrentMember.LevelName), Level)
+                                        MyLevel = Me.LevelFromUniqueName(MyCurrentMember.LevelName)
 
                                     End If
 
@@ -357,7 +357,7 @@ Partial Public Class AdomdCube
         Try
 
             ' Only doubled quotes are collapsed here; the query appends .CHILDREN itself.
-            MyCellSet = Me.GetCellSet(MyMDX, MyApplicationError, New AdomdParameter("MemberUniqueName", Replace(MyUniqueName, "''", "'")))
+            MyCellSet = Me.GetCellSet(MyMDX, Nothing, New AdomdParameter("MemberUniqueName", Replace(MyUniqueName, "''", "'")), MyApplicationError)
 
             If MyCellSet Is Nothing Then
 

@@ -239,6 +239,15 @@ Public Class AdomdCube
     ''' Every provider type reaches Case Else, so this returns Nothing. If GetProviderType throws,
     ''' the function also ends with Nothing.
     ''' </summary>
+    ''' <summary>
+    ''' The provider's own lookup: the ADOMD 8.0 schema for an Analysis Services 2000 server,
+    ''' the 2005 one for every other.
+    ''' </summary>
+    Private Overloads Function GetActions(ByVal MyCoordinate As String) As Actions
+        If Me.Server.ServerType = OlapServerType.MSOLAPServer_2000 Then Return Me.GetAllActions2000(MyCoordinate)
+        Return Me.GetAllActions2005(MyCoordinate)
+    End Function
+
     Public Overrides Function GetActionsByDrillThrough(MyMembers As Cydalio.Common.Strings.CVStrings) As Actions
         Dim myActions As New Actions(Me)
 

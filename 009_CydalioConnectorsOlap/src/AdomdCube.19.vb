@@ -9,7 +9,7 @@ Partial Public Class AdomdCube
 #Region "OLAP 2000 (ADOMD 8.0) sub-routines"
 	''' <summary>
 	''' Returns the cube's actions for one coordinate. It tries positional restrictions first, then
-	''' named ones, then GetActions2000, and swallows every error along the way.
+	''' named ones, then the 2005 lookup, and swallows every error along the way.
 	''' </summary>
 	Private Function GetAllActions2000(ByVal MyCoordinate As String) As Actions
 		Dim RetVal1 As Actions
@@ -208,9 +208,9 @@ Partial Public Class AdomdCube
 
 		Catch ex As Exception
 		End Try
-		' GetActions2000 is reached only when both passes produced no rows.
+		' The 2005 lookup is reached only when both passes produced no rows.
 		If RetVal2.Count <= 0 Then
-			RetVal1 = Me.GetActions2000(MyCoordinate)
+			RetVal1 = Me.GetAllActions2005(MyCoordinate)
 		Else
 			RetVal1 = RetVal2
 		End If

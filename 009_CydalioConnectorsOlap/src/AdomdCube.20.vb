@@ -39,7 +39,7 @@ Partial Public Class AdomdCube
                     ' rowset in its fixed order. Nothing leaves a restriction unset, index 5
                     ' carries the coordinate and index 6 the coordinate type.
                     Dim arr(6) As String
-                    arr(0) = Name
+                    arr(0) = Database.Name
                     arr(1) = Nothing
                     arr(2) = Name
                     arr(3) = Nothing

@@ -28,8 +28,8 @@ LoopIt:
 
         Try
             ' With no connection, the empty collection is returned rather than an error.
-            If Me.Connection Is Nothing Then Return dms
-            ADODBcn = Me.Connection
+            If Me.Database.ActiveConnection Is Nothing Then Return dms
+            ADODBcn = Me.Database.ActiveConnection
 
             ' This uses the shared connection itself, so it is left open afterwards; only a closed
             ' one is opened.
@@ -60,11 +60,11 @@ LoopIt:
                     End If
 
                     If Not IsDBNull(rows("DIMENSION_TYPE")) Then
-                        dm.DimensionType = rows("DIMENSION_TYPE")
+                        dm.Type = rows("DIMENSION_TYPE")
                     End If
 
                     If Not IsDBNull(rows("DIMENSION_CARDINALITY")) Then
-                        dm.Count = rows("DIMENSION_CARDINALITY")
+                        dm.Cardinality = rows("DIMENSION_CARDINALITY")
                     End If
 
                     If Not IsDBNull(rows("DIMENSION_ORDINAL")) Then
@@ -72,17 +72,17 @@ LoopIt:
                     End If
 
                     If Not IsDBNull(rows("DEFAULT_HIERARCHY")) Then
-                        dm.DefaultHierarchy = rows("DEFAULT_HIERARCHY")
+                        dm.DefaultHierarchyName = rows("DEFAULT_HIERARCHY")
                     End If
 
                     If Not IsDBNull(rows("IS_VIRTUAL")) Then
-                        dm.Virtual = rows("IS_VIRTUAL")
+                        dm.IsVirtual = rows("IS_VIRTUAL")
                     End If
 
-                    If Not IsDBNull(rows("IS_READWRITE")) Then dm.Writeable = rows("IS_READWRITE")
+                    If Not IsDBNull(rows("IS_READWRITE")) Then dm.IsReadWrite = rows("IS_READWRITE")
 
                     If Not IsDBNull(rows("DIMENSION_IS_VISIBLE")) Then
-                        dm.Visible = rows("DIMENSION_IS_VISIBLE")
+                        dm.IsVisible = rows("DIMENSION_IS_VISIBLE")
                     End If
 
                     dms.Add(dm)
@@ -123,8 +123,8 @@ LoopIt:
             Dim res As New AdomdRestrictionCollection
 
             ' This is a separate connection built from the shared one, so disposing it below
-            ' leaves Me.Connection as it was.
-            ADODBcn = New AdomdConnection(CType(Me.Connection, AdomdConnection))
+            ' leaves the database's connection as it was.
+            ADODBcn = New AdomdConnection(CType(Me.Database.ActiveConnection, AdomdConnection))
 
             Try
 
@@ -174,7 +174,7 @@ LoopIt:
                             If Not IsDBNull(rows("CHILDREN_CARDINALITY")) Then
                                 ' The child count is stored as a Long under "ChildCount"; a member
                                 ' with a DBNull count gets no such property.
-                                mem.MemberProperties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
+                                mem.MemberProperties.Add("ChildCount", GetType(Long), CLng(rows("CHILDREN_CARDINALITY")))
                             End If
 
                             mems.Add(mem, False)
@@ -217,7 +217,7 @@ LoopIt:
 
             Dim res As New AdomdRestrictionCollection
 
-            ADODBcn = New AdomdConnection(CType(Me.Connection, AdomdConnection))
+            ADODBcn = New AdomdConnection(CType(Me.Database.ActiveConnection, AdomdConnection))
             Try
 
                 If ADODBcn.State = ConnectionState.Closed Then ADODBcn.Open()
@@ -269,7 +269,7 @@ LoopIt:
                             End If
 
                             If Not IsDBNull(rows("CHILDREN_CARDINALITY")) Then
-                                chldre.MemberProperties("ChildCount") = CLng(rows("CHILDREN_CARDINALITY"))
+                                chldre.MemberProperties.Add("ChildCount", GetType(Long), CLng(rows("CHILDREN_CARDINALITY")))
                             End If
 
                             chldres.Add(chldre, False)
