@@ -53,7 +53,7 @@ Public Class ReportViewerSource
     ''' This always builds exactly one sheet with one group holding a single panel bound to this
     ''' viewer.
     ''' </summary>
-    Public Overridable Function GetReportSheetTypes(ByVal MySolution As Solution, Optional ByVal myDirection As PanelDirection = PanelDirection.Callback) As ReportSheetTypes
+    Public Overridable Function GetReportSheetTypes(ByVal MySolution As Solution, Optional ByVal myDirection As PanelDirection = PanelDirection.Vertical) As ReportSheetTypes Implements INewWindow.GetReportSheetTypes
 
         Dim myReportSheetTypes As ReportSheetTypes
         Dim myReportSheetType As ReportSheetType
@@ -247,7 +247,7 @@ Public Class ReportViewerSource
 
     Public ReadOnly Property QueryType() As Cydalio.Solutions.QueryTypeEnum Implements IQuery.QueryType
         Get
-            Return Cydalio.Solutions.QueryTypeEnum.Reporting
+            Return Cydalio.Solutions.QueryTypeEnum.ReportViewer
         End Get
     End Property
     Public Property QueryUsageMode() As Cydalio.Solutions.QueryUsageMode Implements IQuery.QueryUsageMode

@@ -38,7 +38,7 @@ Public Class WebBrowserSource
 #Region "Methods"
 
     Public Overridable Function GetReportSheetTypes(ByVal MySolution As Solution, _
-        Optional ByVal myDirection As PanelDirection = PanelDirection.Horizontal) As Cydalio.Solutions.ReportSheetTypes
+        Optional ByVal myDirection As PanelDirection = PanelDirection.Vertical) As Cydalio.Solutions.ReportSheetTypes Implements INewWindow.GetReportSheetTypes
 
         Dim myResult As ReportSheetTypes
         Dim myReportGroupType As ReportGroupType
@@ -53,7 +53,7 @@ Public Class WebBrowserSource
         myReportSheetType = New ReportSheetType("Sheet 1", MySolution)
 
         myReportGroupType = New ReportGroupType("Group 1")
-        myReportPanelType = New ReportPanelType(Me.QueryType, Me, "PowerPanel 1", Solutions.QueryUsageMode.Normal)
+        myReportPanelType = New ReportPanelType(Me.QueryType, Me, "PowerPanel 1", Solutions.QueryUsageMode.Pivot)
         myReportGroupType.ReportPanelTypes.Add(myReportPanelType)
 
         myReportSheetType.ReportGroupTypes.Add(myReportGroupType)
@@ -95,22 +95,22 @@ Public Class WebBrowserSource
 
     End Function
 
-    Public Sub ChangeDataSource(ByVal MyDataSource As Solutions.DataSource)
+    Public Sub ChangeDataSource(ByVal MyDataSource As Solutions.DataSource) Implements IQuery.ChangeDataSource
 
 
     End Sub
 
-    Public Sub CancelQuery()
+    Public Sub CancelQuery() Implements IQuery.CancelQuery
 
 
     End Sub
 
-    Public Sub ExecuteParameters()
+    Public Sub ExecuteParameters() Implements IQuery.ExecuteParameters
 
 
     End Sub
 
-    Public Sub RefreshQuery()
+    Public Sub RefreshQuery() Implements IQuery.RefreshQuery
         ExecuteQuery()
     End Sub
 
@@ -196,7 +196,7 @@ Public Class WebBrowserSource
         End Get
     End Property
 
-    Public Sub ExecuteQuery()
+    Public Sub ExecuteQuery() Implements IQuery.ExecuteQuery
 
         Dim myURL As Uri
         Dim myTagURL As Uri
@@ -326,7 +326,7 @@ Public Class WebBrowserSource
 
     Public ReadOnly Property QueryType() As Solutions.QueryTypeEnum Implements IQuery.QueryType
         Get
-            Return QueryTypeEnum.Website
+            Return QueryTypeEnum.WebBrowser
 
         End Get
     End Property
@@ -341,7 +341,7 @@ Public Class WebBrowserSource
     End Property
 
 #Region "Save"
-    Public Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
+    Public Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True) Implements IQuery.SaveQuery
         Dim myHasSolution As Boolean
         Dim mySolution As Solutions.WebBrowser
         Dim myNode As Xml.XmlNode
