@@ -43,7 +43,7 @@ Namespace OlapParser
                 Return ReturnValue
             End If
         End Function
-        Public ReadOnly Property [Item](ByVal Mykey As String) As ParserHierarchy
+        Default Public Overloads ReadOnly Property [Item](ByVal Mykey As String) As ParserHierarchy
             Get
                 If Me.Count <= 0 Then
                     Return Nothing

@@ -30,7 +30,7 @@ Public Class CVInnerFunctions
     ''' Returns the first item whose name matches exactly (ordinal, case-sensitive), or Nothing when
     ''' none matches.
     ''' </summary>
-    Public Shadows ReadOnly Property Item(ByVal Mykey As String) As CVInnerFunction
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As CVInnerFunction
         Get
             Dim HaveItem As Boolean
             Dim MyTempItem As CVInnerFunction = Nothing

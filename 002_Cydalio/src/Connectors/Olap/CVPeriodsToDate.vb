@@ -144,7 +144,7 @@ Namespace Connectors.Olap
         ''' Matches Mykey against level unique names, ignoring case. It returns the first match, or
         ''' Nothing when the list is empty or nothing matches.
         ''' </summary>
-        Public Overloads ReadOnly Property Item(ByVal Mykey As String) As CVPeriodsToDate
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As CVPeriodsToDate
             Get
                 Dim myResult As CVPeriodsToDate = Nothing
                 Dim myIndex As Integer

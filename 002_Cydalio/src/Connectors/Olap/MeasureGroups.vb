@@ -67,7 +67,7 @@ Public Class MeasureGroups
     ''' <summary>
     ''' Returns the first group whose name matches the key ignoring case, or Nothing when none does.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal Mykey As String) As MeasureGroup
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As MeasureGroup
         Get
             For Each myItem As MeasureGroup In Me
                 If myItem.Name.ToUpper.Equals(Mykey.ToUpper) Then

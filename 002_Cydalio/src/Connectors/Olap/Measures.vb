@@ -107,7 +107,7 @@ Public Class Measures
     ''' <summary>
     ''' Returns the first measure whose UniqueName matches the key ignoring case, or Nothing.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal Mykey As String) As Measure
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As Measure
         Get
             For Each myItem As Measure In Me
                 If myItem.UniqueName.ToUpper.Equals(Mykey.ToUpper) Then

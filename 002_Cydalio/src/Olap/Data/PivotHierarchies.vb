@@ -65,7 +65,7 @@ Namespace Olap.Data
             Return MyResult
         End Function
 
-        Public ReadOnly Property Item(ByVal Mykey As String) As PivotHierarchy
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotHierarchy
             Get
                 Dim mykbase As PivotHierarchy = Nothing
                 Dim element As PivotHierarchy

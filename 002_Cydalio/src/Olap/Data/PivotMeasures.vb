@@ -48,7 +48,7 @@ Public Class PivotMeasures
     ''' <summary>
     ''' Returns the first measure whose name matches ignoring case, or Nothing when none does.
     ''' </summary>
-    Public Shadows ReadOnly Property Item(ByVal Mykey As String) As PivotMeasure
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotMeasure
         Get
             If Count <= 0 Then Return Nothing
             For Each acte As PivotMeasure In Me
