@@ -14,7 +14,7 @@ Partial Public Class AdomdPivotTable
     ''' Sizes the grid for the given data counts and then lays out the pivot, exceptions and member
     ''' properties.
     ''' </summary>
-    Protected Overrides Sub PrepareGridLayout(ByVal rowCount As Integer, ByVal colCount As Integer)
+    Protected Sub PrepareGridLayout(ByVal rowCount As Integer, ByVal colCount As Integer)
         Me.ResetGridFormatting(rowCount, colCount)
         Me.DrawStaticGrid()
         ' Counts include the fixed header rows and columns, e.g. 5 data columns with 2 fixed
@@ -36,7 +36,7 @@ Partial Public Class AdomdPivotTable
     End Sub
 
 
-    Protected Overrides Sub PrepareTableStyleDefaults()
+    Protected Sub PrepareTableStyleDefaults()
         Me.TableStyleNameHeader.BackColor = System.Drawing.SystemColors.ControlLight
         Me.TableStyleNameHeader.WordWrap = False
         Me.TableStyleNameColHeader.BackColor = System.Drawing.Color.DarkGray

@@ -89,7 +89,7 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
-    Public Overrides Sub Paste(ByVal MyDataObject As Object)
+    Public Sub Paste(ByVal MyDataObject As Object)
         Dim xIsCorect As Boolean = MyDataObject Is Nothing
         If xIsCorect Then
             Return

@@ -14,7 +14,7 @@ Partial Public Class AdomdPivotTable
     ''' Builds, registers and returns a graph for one measure. Any exception yields Nothing and
     ''' nothing is added to the grid control.
     ''' </summary>
-    Public Overrides Function GetPivotGraph(ByVal MyPivotGraphSetting As PivotGraphSetting, ByVal MyPivotMeasure As PivotMeasure) As PivotGraph
+    Public Overloads Function GetPivotGraph(ByVal MyPivotGraphSetting As PivotGraphSetting, ByVal MyPivotMeasure As PivotMeasure) As PivotGraph
         Try
             Dim MyAdomdPivotGraph As New AdomdPivotGraph(Me)
             Dim MyPivotGraphData As PivotGraphData
@@ -46,7 +46,7 @@ Partial Public Class AdomdPivotTable
     ''' Same as the single-measure overload, but for several measures. Any exception yields
     ''' Nothing and the graph is not registered.
     ''' </summary>
-    Public Overrides Function GetPivotGraph(ByVal MyPivotGraphSetting As PivotGraphSetting, ByVal MyPivotMeasures As PivotMeasures) As PivotGraph
+    Public Overloads Function GetPivotGraph(ByVal MyPivotGraphSetting As PivotGraphSetting, ByVal MyPivotMeasures As PivotMeasures) As PivotGraph
         Try
             Dim MyAdomdPivotGraph As New AdomdPivotGraph(Me)
             SetMyPivotGraphSetting(MyAdomdPivotGraph, MyPivotGraphSetting)
@@ -86,7 +86,7 @@ Partial Public Class AdomdPivotTable
     ''' Builds one series per requested measure from a two-axis cell set. Returns Nothing unless
     ''' there are exactly two axes, and an empty result when the grid holds no measures.
     ''' </summary>
-    Public Overrides Function GetPivotGraphData(ByVal MySourceMeasures As PivotMeasures) As PivotGraphData
+    Public Overloads Function GetPivotGraphData(ByVal MySourceMeasures As PivotMeasures) As PivotGraphData
         Dim i As Integer
         Dim count As Integer = 0
         Dim axeLength As Integer

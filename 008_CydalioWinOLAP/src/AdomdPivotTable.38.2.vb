@@ -15,7 +15,7 @@ Partial Public Class AdomdPivotTable
     ''' for every column or row. With a single measure, MySourceMeasure is read only when a row
     ''' has no header caption.
     ''' </summary>
-    Public Overrides Function GetPivotGraphData(ByVal MySourceMeasure As Cydalio.Olap.Data.PivotMeasure) As Cydalio.Olap.Data.PivotGraphData
+    Public Overloads Function GetPivotGraphData(ByVal MySourceMeasure As Cydalio.Olap.Data.PivotMeasure) As Cydalio.Olap.Data.PivotGraphData
         Dim myPivotGraphData As Cydalio.Olap.Data.PivotGraphData
         Dim myPointCount As Integer
         Dim myData As System.Array

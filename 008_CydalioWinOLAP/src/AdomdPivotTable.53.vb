@@ -10,12 +10,12 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' Member's of a heirarchy
     ''' </summary>
-    Private Overloads Function GetDimensionMembers(ByVal MyHeirarchy As Cydalio.Connectors.Olap.Hierarchy) As Data.AdomdMembers
+    Private Overloads Function GetDimensionMembers(ByVal MyHeirarchy As Cydalio.Connectors.Olap.Hierarchy) As AdomdMembers
 
         '   Get the heirarchy from the Cube and Determine what members are on the
         '   axis in that cube for that heirarchy
         '
-        Dim MyMembers As New Data.AdomdMembers
+        Dim MyMembers As New AdomdMembers
         Dim MyY_Position As Microsoft.AnalysisServices.AdomdClient.Position
         Dim MyY_Member As Microsoft.AnalysisServices.AdomdClient.Member
         Dim MyX_Position As Microsoft.AnalysisServices.AdomdClient.Position
@@ -192,13 +192,13 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private Overloads Function GetDimensionMembers( _
     ByRef MyAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member, _
-    ByVal MyTableAxisIndex As Cydalio.Olap.Data.PivotAxisIndex) As Data.AdomdMembers
+    ByVal MyTableAxisIndex As Cydalio.Olap.Data.PivotAxisIndex) As AdomdMembers
 
 
         '   Get the heirarchy from the Cube and Determine what members are on the
         '   axis in that cube for that heirarchy
         '
-        Dim MyMembers As New Data.AdomdMembers
+        Dim MyMembers As New AdomdMembers
         Dim MyY_Position As Microsoft.AnalysisServices.AdomdClient.Position
         Dim MyY_Member As Microsoft.AnalysisServices.AdomdClient.Member
         Dim MyX_Position As Microsoft.AnalysisServices.AdomdClient.Position

@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
     End Sub
 
 
-    Public Overrides Function IsCellHighlighted(ByVal MyRow As Integer, ByVal MyCol As Integer) As Boolean
+    Public Function IsCellHighlighted(ByVal MyRow As Integer, ByVal MyCol As Integer) As Boolean
 
         Dim bcheck As Boolean = False
         Dim bcheck2 As Boolean = False

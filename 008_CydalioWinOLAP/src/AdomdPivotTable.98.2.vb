@@ -144,7 +144,7 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' Returns Nothing when the grid has no rows or columns past the offsets.
     ''' </summary>
-    Public Overrides Function GetSmartTableFromGrid() As SmartTable
+    Public Function GetSmartTableFromGrid() As SmartTable
 
         Dim ColIndex, RowIndex, MeasuresCount, DimensionsCount As Integer
         Dim ReturnTable As SmartTable

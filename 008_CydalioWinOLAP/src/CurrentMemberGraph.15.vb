@@ -31,7 +31,7 @@ Partial Public Class CurrentMemberGraph
         ' base call, group 0 always ends up stacked whatever the base method set.
         Me.OlapGraph.ChartGroups(0).Stacked = True
     End Sub
-    Protected Overrides Sub SetStylesForGraph()
+    Public Overrides Sub SetStylesForGraph()
         MyBase.SetStylesForGraph()
         ' Legend and footer colours are copied from cell (0, 0) only when the legend is shown,
         ' so GraphObject must have that cell in that case.
@@ -70,7 +70,7 @@ Partial Public Class CurrentMemberGraph
             Me.AxisX.Visible = False
         End If
     End Sub
-    Protected Overrides Sub SetAxisYForGraph()
+    Public Overrides Sub SetAxisYForGraph()
         MyBase.SetAxisYForGraph()
         If GraphObject.Graph.Type = GraphEnum.Segmentaion Or GraphObject.Graph.Type = GraphEnum.RankStability Or GraphObject.Graph.Type = GraphEnum.Simulation Then
             ' With AutoMin, AutoMax and the automatic unit spacing turned off, the fixed

@@ -143,7 +143,7 @@ Public Class RSMember
     ''' Fits rank = b*i + a by least squares, where i is the 1-based position of each time member,
     ''' and stores the fitted value in RankData.
     ''' </summary>
-    Public Sub CalculateTrend()
+    Public Sub CalculateTrend() Implements IRSMember.CalculateTrend
         Dim i As Integer, sumXY As Double
         Dim sumX As Double, sumX2 As Double
         Dim a As Double, b As Double
@@ -186,7 +186,7 @@ Public Class RSMember
     ''' member for the current measure, filtered to this member. The results go into TrendData.
     ''' </summary>
     Public Sub PrepareCurrentMemberTrend(ByRef MyRSData As RSData, _
-                                         ByRef MyCube As Cydalio.Connectors.Olap.Cube)
+                                         ByRef MyCube As Cydalio.Connectors.Olap.Cube) Implements IRSMember.PrepareCurrentMemberTrend
 
         Dim sb As StringBuilder
         Dim MdxSelect As String, MdxMember As String, MdxRank As String
@@ -367,7 +367,7 @@ Public Class RSMember
     ''' Builds HTML rows of each period's ActualValue against the TrendData returned by the cube
     ''' query.
     ''' </summary>
-    Public ReadOnly Property DataTooltip() As String Implements IRSMember.DataTooltip
+    Public ReadOnly Property DataTooltip() As String
         Get
             Dim s As String
             Dim td As RSTimeMember, j As Integer, k As Integer, LastYear As Integer
@@ -443,7 +443,7 @@ Public Class RSMember
         End Get
     End Property
 
-    Public ReadOnly Property RankTooltip() As String Implements IRSMember.RankTooltip
+    Public ReadOnly Property RankTooltip() As String
         Get
             Dim s As String
             Dim td As RSTimeMember, j As Integer, k As Integer, LastYear As Integer
