@@ -145,6 +145,9 @@ Public Class ReportGroupType
         End Set
     End Property
 
+    ' The group's share of the sheet in percent; 0 leaves the share to the layout.
+    Public Property Size() As Integer
+
     Public ReadOnly Property ReportPanelTypes() As ReportPanelTypes
         Get
             If mvarReportPanelTypes Is Nothing Then
@@ -237,6 +240,10 @@ Public Class ReportPanelType
 
     ' The data source the panel's query connects through, written into the report file.
     Public Property DataSource() As Object
+
+    ' The panel's share of its group in percent (0 leaves it to the layout) and its description.
+    Public Property Size() As Integer
+    Public Property Description() As String
 
     Public Property Lag() As Integer
         Get

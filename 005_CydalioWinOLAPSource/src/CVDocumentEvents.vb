@@ -3,6 +3,7 @@
 ''' </summary>
 Public Enum CVDocumentEvents
     Unknown
+    ReportFiltersProperty
     ActiveSheetChanged
     ApplicationEvent
     BeginUpdate

@@ -15,10 +15,6 @@ Public MustInherit Class CVMultiReport
     Inherits C1DockingTabPage
     Implements ILocalization, IColorSchema, IBaseDocument, ILicense, IImageList, IBaseDocumentHelper
 
-    Enum CVDocumentEvents
-        Unknown
-        ReportFiltersProperty
-    End Enum
     Dim mvarFirstPass As Boolean = True
     Dim mvarOwnerForm As System.Windows.Forms.Form
     Dim mvarCVDocumentSource As CVDocumentSourceEnum
@@ -82,7 +78,7 @@ Public MustInherit Class CVMultiReport
     End Property
     Public ReadOnly Property CVReportSheets() As C1DockingTabPages Implements IBaseDocument.CVReportSheets
         Get
-            Return Me.TabMain.TabPages
+            Return Me.TabMain.Pages
         End Get
     End Property
 

@@ -14,12 +14,12 @@ Partial Public MustInherit Class CVReportSheet
         Dim _ret As Boolean = False
         Dim _total As Integer = 0
         Dim _found As Boolean = False
-        If Me.CascadePanels.Items Is Nothing = False AndAlso Me.CascadePanels.Items.Count > 0 Then
-            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.CascadePanels.Items
-                If p.Items Is Nothing = False AndAlso p.Items.Count > 0 Then
+        If Me.MainPanel.SmartPanelGroups Is Nothing = False AndAlso Me.MainPanel.SmartPanelGroups.Count > 0 Then
+            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                If p.SmartPanels Is Nothing = False AndAlso p.SmartPanels.Count > 0 Then
                     ' Only viewers holding at least one panel add to the total or are checked
                     ' for the graph suffix.
-                    _total += p.Items.Count
+                    _total += p.SmartPanels.Count
                     If String.IsNullOrEmpty(p.Name) = False AndAlso p.Name.EndsWith(GRAPH_PANEL_VIEWER) Then
                         _found = True
                     End If
@@ -41,17 +41,17 @@ Partial Public MustInherit Class CVReportSheet
     ''' </summary>
     Public Function IsItemPresent(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy) As Cydalio.Olap.Data.PivotAxisIndex
         Dim _ret As Cydalio.Olap.Data.PivotAxisIndex = PivotAxisIndex.None
-        If Me.CascadePanels.Items Is Nothing = False AndAlso Me.CascadePanels.Items.Count > 0 Then
-            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.CascadePanels.Items
-                If p.Items Is Nothing = False AndAlso p.Items.Count > 0 Then
+        If Me.MainPanel.SmartPanelGroups Is Nothing = False AndAlso Me.MainPanel.SmartPanelGroups.Count > 0 Then
+            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                If p.SmartPanels Is Nothing = False AndAlso p.SmartPanels.Count > 0 Then
                     Dim _pivot As PivotTable
-                    For Each c As Cydalio.Win.Controls.SmartPanel In p.Items
+                    For Each c As Cydalio.Win.Controls.SmartPanel In p.SmartPanels
                         ' Only the first child control is examined, and only when its
                         ' immediate base type is PivotTable, so a PivotTable itself or a
                         ' deeper subclass is skipped.
                         If c.Controls.Count > 0 AndAlso c.Controls(0).GetType.BaseType Is GetType(PivotTable) Then
                             _pivot = CType(c.Controls(0), PivotTable)
-                            Dim _parser As Cydalio.OlapParser.ParserBuilder = _pivot.Parser
+                            Dim _parser As Cydalio.OlapParser.ParserBuilder = _pivot.ParserBuilder
                             If _parser Is Nothing = False Then
                                 _ret = _parser.IsItemPresent(MyHierarchy)
                             End If
@@ -79,16 +79,16 @@ Partial Public MustInherit Class CVReportSheet
     Public Overridable ReadOnly Property IsParametersAvailable() As Boolean
         Get
             Dim _paramsType As System.Type
-            If Me.CascadePanels.Items Is Nothing = False AndAlso Me.CascadePanels.Items.Count > 0 Then
-                For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.CascadePanels.Items
-                    If p.Items Is Nothing = False AndAlso p.Items.Count > 0 Then
-                        For Each c As Cydalio.Win.Controls.SmartPanel In p.Items
+            If Me.MainPanel.SmartPanelGroups Is Nothing = False AndAlso Me.MainPanel.SmartPanelGroups.Count > 0 Then
+                For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                    If p.SmartPanels Is Nothing = False AndAlso p.SmartPanels.Count > 0 Then
+                        For Each c As Cydalio.Win.Controls.SmartPanel In p.SmartPanels
                             If c.Controls.Count > 0 Then
                                 ' Looks the interface up by its full type name; Nothing means
                                 ' the control does not implement IQuery.
                                 _paramsType = c.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
                                 If _paramsType Is Nothing = False AndAlso _paramsType.IsInterface Then
-                                    If CType(c.Controls(0), Cydalio.Solutions.IQuery).Parameters.Count > 0 Then
+                                    If CType(c.Controls(0), Cydalio.Solutions.IQuery).PivotParameters.Count > 0 Then
                                         Return True
                                     End If
                                 End If
@@ -126,10 +126,10 @@ Partial Public MustInherit Class CVReportSheet
     End Property
     Public Sub PrepareCascadePanels()
         Me.CascadePanels.Clear()
-        If Me.CascadePanels.Items Is Nothing = False AndAlso Me.CascadePanels.Items.Count > 0 Then
-            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.CascadePanels.Items
-                If p.Items Is Nothing = False AndAlso p.Items.Count > 0 Then
-                    For Each c As Cydalio.Win.Controls.SmartPanel In p.Items
+        If Me.MainPanel.SmartPanelGroups Is Nothing = False AndAlso Me.MainPanel.SmartPanelGroups.Count > 0 Then
+            For Each p As Cydalio.Win.Controls.SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                If p.SmartPanels Is Nothing = False AndAlso p.SmartPanels.Count > 0 Then
+                    For Each c As Cydalio.Win.Controls.SmartPanel In p.SmartPanels
                         Me.CascadePanels.Add(c)
                     Next
                 End If

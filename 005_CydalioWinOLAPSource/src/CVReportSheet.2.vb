@@ -138,13 +138,13 @@ Partial Public MustInherit Class CVReportSheet
 
         PanelType = CType(MySmartPanel.Tag, ReportPanelType)
         ' A ReportPanelType with no Source gives nothing to build.
-        If PanelType.Source Is Nothing Then Exit Sub
+        If PanelType.Tag Is Nothing Then Exit Sub
 
         ' Each case compares exact runtime types with Is, so a subclass of a listed type
         ' matches no case and the panel stays empty. The first matching case wins.
         Select Case True
-            Case PanelType.Source.GetType Is GetType(Cydalio.Connectors.Olap.Action)
-                mmAction = CType(PanelType.Source, Cydalio.Connectors.Olap.Action)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Connectors.Olap.Action)
+                mmAction = CType(PanelType.Tag, Cydalio.Connectors.Olap.Action)
                 ' Only URL actions get a viewer. Any other action type leaves the panel empty.
                 If mmAction.ActionType = ActionTypeEnum.Url Then
                     mmActionWebSource = New WebBrowserSource
@@ -155,32 +155,32 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmActionWebSource)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(Cydalio.Solutions.WebBrowser)
-                mmWebBrowser = CType(PanelType.Source, Cydalio.Solutions.WebBrowser)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.WebBrowser)
+                mmWebBrowser = CType(PanelType.Tag, Cydalio.Solutions.WebBrowser)
                 mmWebBrowserSource = New WebBrowserSource
                 ' The WebBrowser definition travels in Tag, as with actions.
                 mmWebBrowserSource.Tag = mmWebBrowser
                 mmWebBrowserSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(mmWebBrowserSource)
 
-            Case PanelType.Source.GetType Is GetType(Cydalio.Solutions.ReportViewer)
-                mmReportViewer = CType(PanelType.Source, Cydalio.Solutions.ReportViewer)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.ReportViewer)
+                mmReportViewer = CType(PanelType.Tag, Cydalio.Solutions.ReportViewer)
                 mmReportViewerSource = New ReportViewerSource
                 ' The ReportViewer definition travels in Tag.
                 mmReportViewerSource.Tag = mmReportViewer
                 mmReportViewerSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(mmReportViewerSource)
 
-            Case PanelType.Source.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report)
-                mmReport = CType(PanelType.Source, Cydalio.ReportingServices.ObjectModel.Report)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report)
+                mmReport = CType(PanelType.Tag, Cydalio.ReportingServices.ObjectModel.Report)
                 mmReportSource = New ReportViewerSource
                 ' The report object model travels in Tag.
                 mmReportSource.Tag = mmReport
                 mmReportSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(mmReportSource)
 
-            Case PanelType.Source.GetType Is GetType(SQLData)
-                mmSQLData = CType(PanelType.Source, SQLData)
+            Case PanelType.Tag.GetType Is GetType(SQLData)
+                mmSQLData = CType(PanelType.Tag, SQLData)
                 ' SQL data needs no cube connection. The table is built directly from the data
                 ' source, name and query.
                 If mmSQLData IsNot Nothing AndAlso mmSQLData.DataSource IsNot Nothing Then
@@ -192,8 +192,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmSQLTable)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(DAXData)
-                mmDAXData = CType(PanelType.Source, DAXData)
+            Case PanelType.Tag.GetType Is GetType(DAXData)
+                mmDAXData = CType(PanelType.Tag, DAXData)
                 If mmDAXData IsNot Nothing AndAlso mmDAXData.DataSource IsNot Nothing Then
                     Dim mmError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
                     ' The DAX table is created only after Connect returns a cube. If Connect
@@ -219,8 +219,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(SAData)
-                mmSAData = CType(PanelType.Source, SAData)
+            Case PanelType.Tag.GetType Is GetType(SAData)
+                mmSAData = CType(PanelType.Tag, SAData)
                 ' The data source must be exactly DataSource. Any other type, including a
                 ' subclass, leaves the panel empty.
                 If mmSAData IsNot Nothing AndAlso mmSAData.DataSource IsNot Nothing AndAlso mmSAData.DataSource.GetType Is GetType(DataSource) Then
@@ -242,8 +242,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(RSData)
-                mmRSData = CType(PanelType.Source, RSData)
+            Case PanelType.Tag.GetType Is GetType(RSData)
+                mmRSData = CType(PanelType.Tag, RSData)
                 ' Same exact DataSource check as for segmentation data.
                 If mmRSData IsNot Nothing AndAlso mmRSData.DataSource IsNot Nothing AndAlso mmRSData.DataSource.GetType Is GetType(DataSource) Then
                     mmRSDataSource = CType(mmRSData.DataSource, DataSource)
@@ -265,8 +265,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(WebBrowserSource)
-                mmWebSourceLocal = CType(PanelType.Source, WebBrowserSource)
+            Case PanelType.Tag.GetType Is GetType(WebBrowserSource)
+                mmWebSourceLocal = CType(PanelType.Tag, WebBrowserSource)
                 ' The panel gets whatever Clone returns, never the stored source object
                 ' itself. A Nothing result adds nothing.
                 mmWebSourceNet = CType(mmWebSourceLocal.Clone(), WebBrowserSource)
@@ -275,8 +275,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmWebSourceNet)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(ReportViewerSource)
-                mmReportSourceLocal = CType(PanelType.Source, ReportViewerSource)
+            Case PanelType.Tag.GetType Is GetType(ReportViewerSource)
+                mmReportSourceLocal = CType(PanelType.Tag, ReportViewerSource)
                 ' The panel gets the result of Clone, not the stored source.
                 mmReportSourceClone = CType(mmReportSourceLocal.Clone(), ReportViewerSource)
                 If mmReportSourceClone IsNot Nothing Then
@@ -284,8 +284,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmReportSourceClone)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(KPIViewerSource)
-                mmKPISourceLocal = CType(PanelType.Source, KPIViewerSource)
+            Case PanelType.Tag.GetType Is GetType(KPIViewerSource)
+                mmKPISourceLocal = CType(PanelType.Tag, KPIViewerSource)
                 ' The panel gets the result of Clone, not the stored source.
                 mmKPISource = CType(mmKPISourceLocal.Clone(), KPIViewerSource)
                 If mmKPISource IsNot Nothing Then
@@ -299,8 +299,8 @@ Partial Public MustInherit Class CVReportSheet
                     AddHandler mmKPISource.EventChanged, AddressOf OnKPIViewerSourceEventChanged
                 End If
 
-            Case PanelType.Source.GetType Is GetType(AdomdSegmentationControl)
-                mmAdomdSegmentation = CType(PanelType.Source, AdomdSegmentationControl)
+            Case PanelType.Tag.GetType Is GetType(AdomdSegmentationControl)
+                mmAdomdSegmentation = CType(PanelType.Tag, AdomdSegmentationControl)
                 ' The stored ADOMD control only acts as a factory here. The control that is
                 ' added is the one it creates.
                 mmSegmentation = CType(mmAdomdSegmentation.CreateSegmentationControl(), SegmentationControl)
@@ -312,8 +312,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmSegmentation)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(AdomdRankTrendTable)
-                mmAdomdRankTrendTable = CType(PanelType.Source, AdomdRankTrendTable)
+            Case PanelType.Tag.GetType Is GetType(AdomdRankTrendTable)
+                mmAdomdRankTrendTable = CType(PanelType.Tag, AdomdRankTrendTable)
                 ' The stored ADOMD rank table is used as a factory. No cube is connected here.
                 mmRankTrendTableAdomd = CType(mmAdomdRankTrendTable.CreateRankTrendTable(), RankTrendTable)
                 If mmRankTrendTableAdomd IsNot Nothing Then
@@ -324,8 +324,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmRankTrendTableAdomd)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(AdomdDAXTable)
-                mmAdomdDAXTable = CType(PanelType.Source, AdomdDAXTable)
+            Case PanelType.Tag.GetType Is GetType(AdomdDAXTable)
+                mmAdomdDAXTable = CType(PanelType.Tag, AdomdDAXTable)
                 ' The stored ADOMD DAX table is used as a factory. No cube is connected here.
                 mmDAXTableAdomd = CType(mmAdomdDAXTable.CreateDAXTable(), DAXTable)
                 If mmDAXTableAdomd IsNot Nothing Then
@@ -338,8 +338,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(mmDAXTableAdomd)
                 End If
 
-            Case PanelType.Source.GetType Is GetType(PivotData)
-                mmPivotData = CType(PanelType.Source, PivotData)
+            Case PanelType.Tag.GetType Is GetType(PivotData)
+                mmPivotData = CType(PanelType.Tag, PivotData)
                 ' Same exact DataSource check as for segmentation data. The pivot table is
                 ' built only after Connect returns a cube.
                 If mmPivotData IsNot Nothing AndAlso mmPivotData.DataSource IsNot Nothing AndAlso mmPivotData.DataSource.GetType Is GetType(DataSource) Then
@@ -361,8 +361,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(ParserBuilder)
-                mmParserBuilder = CType(PanelType.Source, ParserBuilder)
+            Case PanelType.Tag.GetType Is GetType(ParserBuilder)
+                mmParserBuilder = CType(PanelType.Tag, ParserBuilder)
                 ' A ParserBuilder goes through the same connect-then-create path as PivotData,
                 ' on its own DataSource.
                 If mmParserBuilder IsNot Nothing AndAlso mmParserBuilder.DataSource IsNot Nothing AndAlso mmParserBuilder.DataSource.GetType Is GetType(DataSource) Then
@@ -384,8 +384,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(ReportPanel)
-                mmReportPanel = CType(PanelType.Source, ReportPanel)
+            Case PanelType.Tag.GetType Is GetType(ReportPanel)
+                mmReportPanel = CType(PanelType.Tag, ReportPanel)
                 ' For a ReportPanel the viewer depends on the exact type of its Query. A
                 ' Nothing query, or a type not listed below, leaves the panel empty.
                 If mmReportPanel.Query IsNot Nothing AndAlso mmReportPanel.Query.GetType Is GetType(PivotQuery) Then
@@ -536,8 +536,8 @@ Partial Public MustInherit Class CVReportSheet
 
             ' Top-level queries from here on connect and create without raising any document
             ' events, unlike the same query types inside a ReportPanel.
-            Case PanelType.Source.GetType Is GetType(SegmentationQuery)
-                mmSegmentationQuery = CType(PanelType.Source, SegmentationQuery)
+            Case PanelType.Tag.GetType Is GetType(SegmentationQuery)
+                mmSegmentationQuery = CType(PanelType.Tag, SegmentationQuery)
                 mmSegmentationCube = CType(mmSegmentationQuery.Connect(), Cube)
                 If mmSegmentationCube IsNot Nothing Then
                     mmSegmentationQueryControl = CType(mmSegmentationQuery.CreateSegmentationControl(), SegmentationControl)
@@ -550,8 +550,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(RankQuadrantQuery)
-                mmRankQuadrantQuery = CType(PanelType.Source, RankQuadrantQuery)
+            Case PanelType.Tag.GetType Is GetType(RankQuadrantQuery)
+                mmRankQuadrantQuery = CType(PanelType.Tag, RankQuadrantQuery)
                 mmRankCube = CType(mmRankQuadrantQuery.Connect(), Cube)
                 If mmRankCube IsNot Nothing Then
                     mmRankQuadrantTable = CType(mmRankQuadrantQuery.CreateRankTrendTable(), RankTrendTable)
@@ -563,8 +563,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(KPIViewer)
-                mmKPIViewer = CType(PanelType.Source, KPIViewer)
+            Case PanelType.Tag.GetType Is GetType(KPIViewer)
+                mmKPIViewer = CType(PanelType.Tag, KPIViewer)
                 mmKPICube = CType(mmKPIViewer.Connect(), Cube)
                 If mmKPICube IsNot Nothing Then
                     mmKPIViewerSource = CType(mmKPIViewer.CreateKPIViewerSource(), KPIViewerSource)
@@ -579,8 +579,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(PivotQuery)
-                mmPivotQuery = CType(PanelType.Source, PivotQuery)
+            Case PanelType.Tag.GetType Is GetType(PivotQuery)
+                mmPivotQuery = CType(PanelType.Tag, PivotQuery)
                 ' Connect must return a cube before the pivot table is created. This path has
                 ' no offline branch.
                 mmPivotQueryCube = CType(mmPivotQuery.Connect(), Cube)
@@ -595,8 +595,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(DAXQuery)
-                mmDAXQuery = CType(PanelType.Source, DAXQuery)
+            Case PanelType.Tag.GetType Is GetType(DAXQuery)
+                mmDAXQuery = CType(PanelType.Tag, DAXQuery)
                 ' A top-level DAXQuery connects first, whereas a DAX query inside a
                 ' ReportPanel does not.
                 mmDAXQueryCube = CType(mmDAXQuery.Connect(), Cube)
@@ -613,8 +613,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case PanelType.Source.GetType Is GetType(SQLTable)
-                mmSQLTableSource = CType(PanelType.Source, SQLTable)
+            Case PanelType.Tag.GetType Is GetType(SQLTable)
+                mmSQLTableSource = CType(PanelType.Tag, SQLTable)
                 ' The panel gets the result of Clone, not the stored SQLTable.
                 mmSQLTableClone = CType(mmSQLTableSource.Clone(), SQLTable)
                 If mmSQLTableClone IsNot Nothing Then
@@ -626,9 +626,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' This case matches on AdomdPivotGraph. The graph is rebuilt from the live pivot
             ' table in the panel named by PivotPanelName, not from stored data.
-            Case PanelType.Source.GetType Is GetType(AdomdPivotGraph)
-                mmPivotGraph = CType(PanelType.Source, PivotGraph)
-                mmPivotGraphPanelName = CType(PanelType.Source, PivotGraph).PivotPanelName
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotGraph)
+                mmPivotGraph = CType(PanelType.Tag, PivotGraph)
+                mmPivotGraphPanelName = CType(PanelType.Tag, PivotGraph).PivotPanelName
                 ' With no owner document or no linked panel name there is nothing to draw
                 ' from, so nothing is added.
                 If mvarOwnerDocument Is Nothing Then Exit Sub
@@ -673,9 +673,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' Same linked-panel rules as the 2D graph. The panel is found by PivotPanelName,
             ' and its first control's direct base must be PivotTable.
-            Case PanelType.Source.GetType Is GetType(AdomdPivotGraph3D)
-                mmPivotGraph3D = CType(PanelType.Source, PivotGraph3D)
-                mmPivotGraph3DPanelName = CType(PanelType.Source, PivotGraph3D).PivotPanelName
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotGraph3D)
+                mmPivotGraph3D = CType(PanelType.Tag, PivotGraph3D)
+                mmPivotGraph3DPanelName = CType(PanelType.Tag, PivotGraph3D).PivotPanelName
                 If mvarOwnerDocument Is Nothing Then Exit Sub
                 If String.IsNullOrEmpty(mmPivotGraph3DPanelName) Then Exit Sub
 
@@ -710,9 +710,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' The quadrant graph is rebuilt from the live rank trend table in the panel named
             ' by RankTrendPanelName.
-            Case PanelType.Source.GetType Is GetType(RankQuadrantGraph)
-                Dim mmRankQuadrantGraph As RankQuadrantGraph = CType(PanelType.Source, RankQuadrantGraph)
-                mmRRPanelName = CType(PanelType.Source, RankQuadrantGraph).RankTrendPanelName
+            Case PanelType.Tag.GetType Is GetType(RankQuadrantGraph)
+                Dim mmRankQuadrantGraph As RankQuadrantGraph = CType(PanelType.Tag, RankQuadrantGraph)
+                mmRRPanelName = CType(PanelType.Tag, RankQuadrantGraph).RankTrendPanelName
                 ' With no owner document or an empty panel name, nothing is added.
                 If mvarOwnerDocument Is Nothing Then Exit Sub
                 If String.IsNullOrEmpty(mmRRPanelName) Then Exit Sub
@@ -736,11 +736,11 @@ Partial Public MustInherit Class CVReportSheet
                     End Select
                 End If
 
-            Case PanelType.Source.GetType Is GetType(AdomdPivotTable)
-                mmAdomdPivotTable = CType(PanelType.Source, AdomdPivotTable)
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotTable)
+                mmAdomdPivotTable = CType(PanelType.Tag, AdomdPivotTable)
                 ' The panel's own UsageMode decides the path, not the stored table's mode.
                 ' Modes other than Offline and Online leave the panel empty.
-                If PanelType.UsageMode = QueryUsageMode.Offline Then
+                If PanelType.QueryUsageMode = QueryUsageMode.Offline Then
                     mmSmartTable = Nothing
                     ' An offline source already holds its SmartTable. An online one is asked
                     ' for it through GetSmartTable(True).
@@ -763,7 +763,7 @@ Partial Public MustInherit Class CVReportSheet
                             MySmartPanel.Controls.Add(mmPivotTableOffline)
                         End If
                     End If
-                ElseIf PanelType.UsageMode = QueryUsageMode.Online Then
+                ElseIf PanelType.QueryUsageMode = QueryUsageMode.Online Then
                     ' In the online path the stored table creates its own pivot table, with no
                     ' smart table in between.
                     mmPivotTableOnline = CType(mmAdomdPivotTable.CreatePivotTable(), PivotTable)

@@ -123,15 +123,15 @@ Partial Public MustInherit Class CVReportSheet
 
         PanelType = CType(MySmartPanel.Tag, Cydalio.Solutions.ReportPanelType)
 
-        If PanelType.PanelSource Is Nothing Then Exit Sub
+        If PanelType.Tag Is Nothing Then Exit Sub
 
         ' The first Case whose test is true wins. Every test compares the exact runtime type,
         ' so a subclass of any listed type matches nothing and the panel stays empty.
         Select Case True
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Connectors.Olap.Action)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Connectors.Olap.Action)
 
-                OlapAction = CType(PanelType.PanelSource, Cydalio.Connectors.Olap.Action)
+                OlapAction = CType(PanelType.Tag, Cydalio.Connectors.Olap.Action)
 
                 ' Only URL actions get a viewer; an action of any other type leaves the panel
                 ' empty.
@@ -142,36 +142,36 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(tmpWebBrowserSource)
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.WebBrowser)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.WebBrowser)
 
-                tmpWebBrowser = CType(PanelType.PanelSource, Cydalio.Solutions.WebBrowser)
+                tmpWebBrowser = CType(PanelType.Tag, Cydalio.Solutions.WebBrowser)
 
                 tmpWebBrowserSource2 = New WebBrowserSource
                 tmpWebBrowserSource2.Tag = tmpWebBrowser
                 tmpWebBrowserSource2.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(tmpWebBrowserSource2)
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.ReportViewer)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.ReportViewer)
 
-                tmpReportViewer = CType(PanelType.PanelSource, Cydalio.Solutions.ReportViewer)
+                tmpReportViewer = CType(PanelType.Tag, Cydalio.Solutions.ReportViewer)
 
                 tmpReportViewerSource = New ReportViewerSource
                 tmpReportViewerSource.Tag = tmpReportViewer
                 tmpReportViewerSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(tmpReportViewerSource)
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Report)
 
-                tmpReportSSRS = CType(PanelType.PanelSource, Cydalio.ReportingServices.ObjectModel.Report)
+                tmpReportSSRS = CType(PanelType.Tag, Cydalio.ReportingServices.ObjectModel.Report)
 
                 tmpReportViewerSource2 = New ReportViewerSource
                 tmpReportViewerSource2.Tag = tmpReportSSRS
                 tmpReportViewerSource2.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(tmpReportViewerSource2)
 
-            Case PanelType.PanelSource.GetType Is GetType(SQLData)
+            Case PanelType.Tag.GetType Is GetType(SQLData)
 
-                tmpSQLDataSource = CType(PanelType.PanelSource, SQLData)
+                tmpSQLDataSource = CType(PanelType.Tag, SQLData)
 
                 ' TableName and TableSchema go through CStr, so the table is built from their
                 ' string forms.
@@ -185,9 +185,9 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(tmpSQLTable)
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(DAXData)
+            Case PanelType.Tag.GetType Is GetType(DAXData)
 
-                tmpDAXData = CType(PanelType.PanelSource, DAXData)
+                tmpDAXData = CType(PanelType.Tag, DAXData)
 
                 If tmpDAXData IsNot Nothing AndAlso tmpDAXData.DataSource IsNot Nothing Then
 
@@ -216,9 +216,9 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(WebBrowserSource)
+            Case PanelType.Tag.GetType Is GetType(WebBrowserSource)
 
-                tmpWebBrowserSource3 = CType(PanelType.PanelSource, WebBrowserSource)
+                tmpWebBrowserSource3 = CType(PanelType.Tag, WebBrowserSource)
                 ' The stored control is not placed in the panel; what Clone returns is.
                 ' Setting Parent on a WinForms control moves it out of its previous container.
                 tmpWebBrowserSource4 = CType(tmpWebBrowserSource3.Clone, WebBrowserSource)
@@ -228,9 +228,9 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(tmpWebBrowserSource4)
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(ReportViewerSource)
+            Case PanelType.Tag.GetType Is GetType(ReportViewerSource)
 
-                tmpReportViewerSource3 = CType(PanelType.PanelSource, ReportViewerSource)
+                tmpReportViewerSource3 = CType(PanelType.Tag, ReportViewerSource)
                 ' Cloned for the same reason as the web browser source, so the configured
                 ' control is not reparented.
                 tmpReportViewerSource4 = CType(tmpReportViewerSource3.Clone, ReportViewerSource)
@@ -240,9 +240,9 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(tmpReportViewerSource4)
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(KPIViewerSource)
+            Case PanelType.Tag.GetType Is GetType(KPIViewerSource)
 
-                tmpKPIViewerSourceTransparent = CType(PanelType.PanelSource, KPIViewerSource)
+                tmpKPIViewerSourceTransparent = CType(PanelType.Tag, KPIViewerSource)
                 ' Cloned so the configured KPI viewer stays where it is. Only the clone gets
                 ' images, colours and the change handler.
                 tmpKPIViewerSourceOrganizer = CType(tmpKPIViewerSourceTransparent.Clone, KPIViewerSource)
@@ -259,9 +259,9 @@ Partial Public MustInherit Class CVReportSheet
                     AddHandler tmpKPIViewerSourceOrganizer.KPIViewerSourceEventChanged, AddressOf OnKPIViewerSourceEventChanged
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Olap.Data.PivotData)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Olap.Data.PivotData)
 
-                tmpPivotDataSource = CType(PanelType.PanelSource, Cydalio.Olap.Data.PivotData)
+                tmpPivotDataSource = CType(PanelType.Tag, Cydalio.Olap.Data.PivotData)
 
                 ' Only an OlapServer whose exact type is DataSource is accepted. Any other
                 ' server type leaves the panel empty.
@@ -293,9 +293,9 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
 
-                tmpParser = CType(PanelType.PanelSource, Cydalio.OlapParser.ParserBuilder)
+                tmpParser = CType(PanelType.Tag, Cydalio.OlapParser.ParserBuilder)
 
                 ' As with PivotData, the parser's DataSource must be exactly DataSource and
                 ' must expose a cube.
@@ -326,9 +326,9 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.ReportPanel)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.ReportPanel)
 
-                tmpPanel = CType(PanelType.PanelSource, Cydalio.Solutions.ReportPanel)
+                tmpPanel = CType(PanelType.Tag, Cydalio.Solutions.ReportPanel)
 
                 ' A ReportPanel wraps one of several query or viewer objects. The branches
                 ' below test its exact type in turn, and an unlisted type adds nothing.
@@ -457,9 +457,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' The same pivot build as a ReportPanel holding a PivotQuery, but without document
             ' events. There is also no InDocument shortcut: the cube is always fetched first.
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.PivotQuery)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.PivotQuery)
 
-                tmpPQ2 = CType(PanelType.PanelSource, Cydalio.Solutions.PivotQuery)
+                tmpPQ2 = CType(PanelType.Tag, Cydalio.Solutions.PivotQuery)
 
                 tmpOlapCubeSource3 = CType(tmpPQ2.GetCube, Cydalio.Connectors.Olap.Cube)
 
@@ -479,9 +479,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' A DAX query without a cube yields nothing. The cube itself is only checked, not
             ' passed on.
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.DAXQuery)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.DAXQuery)
 
-                tmpDQ2 = CType(PanelType.PanelSource, Cydalio.Solutions.DAXQuery)
+                tmpDQ2 = CType(PanelType.Tag, Cydalio.Solutions.DAXQuery)
 
                 tmpDAXCube2 = CType(tmpDQ2.GetCube, Cydalio.Connectors.Olap.Cube)
 
@@ -501,9 +501,9 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(SQLTable)
+            Case PanelType.Tag.GetType Is GetType(SQLTable)
 
-                tmpEmptySQLTable = CType(PanelType.PanelSource, SQLTable)
+                tmpEmptySQLTable = CType(PanelType.Tag, SQLTable)
 
                 ' InDocument SQL tables are deliberately left without a viewer in this method.
                 If PanelType.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.InDocument Then
@@ -525,9 +525,9 @@ Partial Public MustInherit Class CVReportSheet
 
             ' Same as the KPIViewer path inside a ReportPanel, but without the Connecting and
             ' Initializing events.
-            Case PanelType.PanelSource.GetType Is GetType(Cydalio.Solutions.KPIViewer)
+            Case PanelType.Tag.GetType Is GetType(Cydalio.Solutions.KPIViewer)
 
-                tmpKpi2 = CType(PanelType.PanelSource, Cydalio.Solutions.KPIViewer)
+                tmpKpi2 = CType(PanelType.Tag, Cydalio.Solutions.KPIViewer)
 
                 tmpOlapCubeSource4 = CType(tmpKpi2.GetCube, Cydalio.Connectors.Olap.Cube)
 
@@ -548,13 +548,13 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(AdomdPivotGraph)
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotGraph)
 
-                tmpGraph = CType(PanelType.PanelSource, PivotGraph)
+                tmpGraph = CType(PanelType.Tag, PivotGraph)
 
                 ' ParentPanel names another panel of the owner document. The chart is built
                 ' from the pivot table already shown in that panel, not from data of its own.
-                tmpPanelName = CType(PanelType.PanelSource, PivotGraph).ParentPanel
+                tmpPanelName = CType(PanelType.Tag, PivotGraph).ParentPanel
 
                 ' These Exit Sub calls leave the whole method. They are harmless here only
                 ' because nothing follows the outer Select.
@@ -609,11 +609,11 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(AdomdPivotGraph3D)
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotGraph3D)
 
-                tmpGraph4 = CType(PanelType.PanelSource, PivotGraph3D)
+                tmpGraph4 = CType(PanelType.Tag, PivotGraph3D)
 
-                tmpPanelName2 = CType(PanelType.PanelSource, PivotGraph3D).ParentPanel
+                tmpPanelName2 = CType(PanelType.Tag, PivotGraph3D).ParentPanel
 
                 ' As with 2D charts, both the owner document and a non-empty parent panel name
                 ' are required.
@@ -655,9 +655,9 @@ Partial Public MustInherit Class CVReportSheet
 
                 End If
 
-            Case PanelType.PanelSource.GetType Is GetType(AdomdPivotTable)
+            Case PanelType.Tag.GetType Is GetType(AdomdPivotTable)
 
-                tmpdxp7 = CType(PanelType.PanelSource, AdomdPivotTable)
+                tmpdxp7 = CType(PanelType.Tag, AdomdPivotTable)
 
                 If PanelType.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.InDocument Then
 

@@ -26,9 +26,9 @@ Partial Public MustInherit Class CVReportSheet
                 AndAlso CType(ParentForm, DesignDialog).DockPanel.Manager.DockingTabs.PageCount > 0 Then
             For Each panelViewer As SmartPanelViewer In Panels
                 ' Null viewers and viewers with no panels are skipped.
-                If Not panelViewer Is Nothing AndAlso Not panelViewer.Panels Is Nothing AndAlso panelViewer.Panels.Count > 0 Then
+                If Not panelViewer Is Nothing AndAlso Not panelViewer.SmartPanels Is Nothing AndAlso panelViewer.SmartPanels.Count > 0 Then
                     Dim sp As SmartPanel
-                    For Each s In panelViewer.Panels
+                    For Each s In panelViewer.SmartPanels
                         ' CType throws InvalidCastException if a panel is not a SmartPanel.
                         sp = CType(s, SmartPanel)
 

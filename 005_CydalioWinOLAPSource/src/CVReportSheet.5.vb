@@ -27,13 +27,13 @@ Partial Public MustInherit Class CVReportSheet
 
         Dim objPanelType As ReportPanelType = CType(MySmartPanel.Tag, ReportPanelType)
         ' Empty content means there is nothing to show, and the panel is left unchanged.
-        If objPanelType.Content Is Nothing Then Return
+        If objPanelType.Tag Is Nothing Then Return
 
         ' Each case compares exact runtime types, so subclasses of the listed types match no
         ' case and add nothing. Cases are tried top to bottom and the first True one runs.
         Select Case True
-            Case objPanelType.Content.GetType() Is GetType(Cydalio.Connectors.Olap.Action)
-                Dim objAction As Cydalio.Connectors.Olap.Action = CType(objPanelType.Content, Cydalio.Connectors.Olap.Action)
+            Case objPanelType.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Action)
+                Dim objAction As Cydalio.Connectors.Olap.Action = CType(objPanelType.Tag, Cydalio.Connectors.Olap.Action)
                 ' Only URL actions open a browser view; any other action type adds nothing.
                 If objAction.ActionType = ActionTypeEnum.Url Then
                     Dim objSource As WebBrowserSource = New WebBrowserSource()
@@ -45,29 +45,29 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(Cydalio.Solutions.WebBrowser)
-                Dim objWebBrowser As Cydalio.Solutions.WebBrowser = CType(objPanelType.Content, Cydalio.Solutions.WebBrowser)
+            Case objPanelType.Tag.GetType() Is GetType(Cydalio.Solutions.WebBrowser)
+                Dim objWebBrowser As Cydalio.Solutions.WebBrowser = CType(objPanelType.Tag, Cydalio.Solutions.WebBrowser)
                 Dim objSource As WebBrowserSource = New WebBrowserSource()
                 objSource.Tag = objWebBrowser
                 objSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(objSource)
 
-            Case objPanelType.Content.GetType() Is GetType(Cydalio.Solutions.ReportViewer)
-                Dim objReportViewer As Cydalio.Solutions.ReportViewer = CType(objPanelType.Content, Cydalio.Solutions.ReportViewer)
+            Case objPanelType.Tag.GetType() Is GetType(Cydalio.Solutions.ReportViewer)
+                Dim objReportViewer As Cydalio.Solutions.ReportViewer = CType(objPanelType.Tag, Cydalio.Solutions.ReportViewer)
                 Dim objSource As ReportViewerSource = New ReportViewerSource()
                 objSource.Tag = objReportViewer
                 objSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(objSource)
 
-            Case objPanelType.Content.GetType() Is GetType(Report)
-                Dim objReport As Report = CType(objPanelType.Content, Report)
+            Case objPanelType.Tag.GetType() Is GetType(Report)
+                Dim objReport As Report = CType(objPanelType.Tag, Report)
                 Dim objSource As ReportViewerSource = New ReportViewerSource()
                 objSource.Tag = objReport
                 objSource.Parent = MySmartPanel
                 MySmartPanel.Controls.Add(objSource)
 
-            Case objPanelType.Content.GetType() Is GetType(SQLData)
-                Dim objContent As SQLData = CType(objPanelType.Content, SQLData)
+            Case objPanelType.Tag.GetType() Is GetType(SQLData)
+                Dim objContent As SQLData = CType(objPanelType.Tag, SQLData)
                 ' A SQL view needs a source; without one the panel stays empty.
                 If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing Then
                     Dim objSource As SQLTable = New SQLTable(objContent.Source, objContent.Name, objContent.Body)
@@ -78,8 +78,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(DAXData)
-                Dim objContent As DAXData = CType(objPanelType.Content, DAXData)
+            Case objPanelType.Tag.GetType() Is GetType(DAXData)
+                Dim objContent As DAXData = CType(objPanelType.Tag, DAXData)
                 If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing Then
                     Dim objCube As Cube = objContent.Source.Cube
                     ' The cube is read only to check that it exists. The DAX table is built
@@ -102,8 +102,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(SAData)
-                Dim objContent As SAData = CType(objPanelType.Content, SAData)
+            Case objPanelType.Tag.GetType() Is GetType(SAData)
+                Dim objContent As SAData = CType(objPanelType.Tag, SAData)
                 ' Source must be exactly DataSource. A subclass of DataSource is skipped, as
                 ' are missing sources or cubes. The same rule applies to RSData and PivotData
                 ' below.
@@ -125,8 +125,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(RSData)
-                Dim objContent As RSData = CType(objPanelType.Content, RSData)
+            Case objPanelType.Tag.GetType() Is GetType(RSData)
+                Dim objContent As RSData = CType(objPanelType.Tag, RSData)
                 If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
                     Dim objDataSource As DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
@@ -146,8 +146,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(WebBrowserSource)
-                Dim objContent As WebBrowserSource = CType(objPanelType.Content, WebBrowserSource)
+            Case objPanelType.Tag.GetType() Is GetType(WebBrowserSource)
+                Dim objContent As WebBrowserSource = CType(objPanelType.Tag, WebBrowserSource)
                 ' The stored WebBrowserSource is cloned rather than added, so the stored
                 ' control is not reparented into this panel. A Nothing clone adds nothing.
                 Dim objSource As WebBrowserSource = CType(objContent.Clone(), WebBrowserSource)
@@ -156,8 +156,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(ReportViewerSource)
-                Dim objContent As ReportViewerSource = CType(objPanelType.Content, ReportViewerSource)
+            Case objPanelType.Tag.GetType() Is GetType(ReportViewerSource)
+                Dim objContent As ReportViewerSource = CType(objPanelType.Tag, ReportViewerSource)
                 ' Cloned for the same reason as the browser source above.
                 Dim objSource As ReportViewerSource = CType(objContent.Clone(), ReportViewerSource)
                 If objSource IsNot Nothing Then
@@ -165,8 +165,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(KPIViewerSource)
-                Dim objContent As KPIViewerSource = CType(objPanelType.Content, KPIViewerSource)
+            Case objPanelType.Tag.GetType() Is GetType(KPIViewerSource)
+                Dim objContent As KPIViewerSource = CType(objPanelType.Tag, KPIViewerSource)
                 ' Cloned for the same reason as the browser source above. The clone, not the
                 ' stored viewer, gets the event handler.
                 Dim objSource As KPIViewerSource = CType(objContent.Clone(), KPIViewerSource)
@@ -181,8 +181,8 @@ Partial Public MustInherit Class CVReportSheet
                     AddHandler objSource.EventChanged, AddressOf OnKPIViewerSourceEventChanged
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdSegmentationControl)
-                Dim objContent As AdomdSegmentationControl = CType(objPanelType.Content, AdomdSegmentationControl)
+            Case objPanelType.Tag.GetType() Is GetType(AdomdSegmentationControl)
+                Dim objContent As AdomdSegmentationControl = CType(objPanelType.Tag, AdomdSegmentationControl)
                 ' Adomd-prefixed contents are converted into their view control rather than
                 ' cloned. A Nothing result adds nothing.
                 Dim objSource As SegmentationControl = CType(objContent.ToSegmentationControl(), SegmentationControl)
@@ -194,8 +194,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdRankTrendTable)
-                Dim objContent As AdomdRankTrendTable = CType(objPanelType.Content, AdomdRankTrendTable)
+            Case objPanelType.Tag.GetType() Is GetType(AdomdRankTrendTable)
+                Dim objContent As AdomdRankTrendTable = CType(objPanelType.Tag, AdomdRankTrendTable)
                 Dim objSource As RankTrendTable = CType(objContent.ToRankTrendTable(), RankTrendTable)
                 If objSource IsNot Nothing Then
                     objSource.ColorSchema = Me.ColorSchema
@@ -205,8 +205,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdDAXTable)
-                Dim objContent As AdomdDAXTable = CType(objPanelType.Content, AdomdDAXTable)
+            Case objPanelType.Tag.GetType() Is GetType(AdomdDAXTable)
+                Dim objContent As AdomdDAXTable = CType(objPanelType.Tag, AdomdDAXTable)
                 Dim objSource As DAXTable = CType(objContent.ToDAXTable(), DAXTable)
                 If objSource IsNot Nothing Then
                     objSource.ImageList16 = Me.ImageList16
@@ -218,8 +218,8 @@ Partial Public MustInherit Class CVReportSheet
                     MySmartPanel.Controls.Add(objSource)
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(PivotData)
-                Dim objContent As PivotData = CType(objPanelType.Content, PivotData)
+            Case objPanelType.Tag.GetType() Is GetType(PivotData)
+                Dim objContent As PivotData = CType(objPanelType.Tag, PivotData)
                 If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
                     Dim objDataSource As DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
@@ -239,8 +239,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(Cydalio.OlapParser.ParserBuilder)
-                Dim objContent As Cydalio.OlapParser.ParserBuilder = CType(objPanelType.Content, Cydalio.OlapParser.ParserBuilder)
+            Case objPanelType.Tag.GetType() Is GetType(Cydalio.OlapParser.ParserBuilder)
+                Dim objContent As Cydalio.OlapParser.ParserBuilder = CType(objPanelType.Tag, Cydalio.OlapParser.ParserBuilder)
                 ' A parser builder is accepted on the same terms as PivotData: an exact
                 ' DataSource with a cube.
                 If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
@@ -262,8 +262,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(DataSource)
-                Dim objDataSource As DataSource = CType(objPanelType.Content, DataSource)
+            Case objPanelType.Tag.GetType() Is GetType(DataSource)
+                Dim objDataSource As DataSource = CType(objPanelType.Tag, DataSource)
                 If Not String.IsNullOrEmpty(objDataSource.Provider) Then
                     ' Provider is compared upper-cased, so "msolap" and "MsOlap" both match.
                     ' Only MSOLAP builds a view. MSSQL, ODBC, OLEDB, ORACLE and any unlisted
@@ -315,8 +315,8 @@ Partial Public MustInherit Class CVReportSheet
                     End Select
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(ReportPanel)
-                Dim objReportPanel As ReportPanel = CType(objPanelType.Content, ReportPanel)
+            Case objPanelType.Tag.GetType() Is GetType(ReportPanel)
+                Dim objReportPanel As ReportPanel = CType(objPanelType.Tag, ReportPanel)
                 ' The stored query's exact type picks the view. A Query of any other type, or
                 ' none, adds nothing.
                 If objReportPanel.Query IsNot Nothing AndAlso objReportPanel.Query.GetType() Is GetType(PivotQuery) Then
@@ -455,8 +455,8 @@ Partial Public MustInherit Class CVReportSheet
 
             ' Queries stored directly as Content, outside a ReportPanel, build the same views
             ' but raise no document events.
-            Case objPanelType.Content.GetType() Is GetType(SegmentationQuery)
-                Dim objQuery As SegmentationQuery = CType(objPanelType.Content, SegmentationQuery)
+            Case objPanelType.Tag.GetType() Is GetType(SegmentationQuery)
+                Dim objQuery As SegmentationQuery = CType(objPanelType.Tag, SegmentationQuery)
                 Dim objCube As Cube = objQuery.Cube
                 If objCube IsNot Nothing Then
                     Dim objSource As SegmentationControl = New SegmentationControl(objQuery)
@@ -469,8 +469,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(RankQuadrantQuery)
-                Dim objQuery As RankQuadrantQuery = CType(objPanelType.Content, RankQuadrantQuery)
+            Case objPanelType.Tag.GetType() Is GetType(RankQuadrantQuery)
+                Dim objQuery As RankQuadrantQuery = CType(objPanelType.Tag, RankQuadrantQuery)
                 Dim objCube As Cube = objQuery.Cube
                 If objCube IsNot Nothing Then
                     Dim objSource As RankTrendTable = New RankTrendTable(objQuery)
@@ -482,8 +482,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(KPIViewer)
-                Dim objKPIViewer As KPIViewer = CType(objPanelType.Content, KPIViewer)
+            Case objPanelType.Tag.GetType() Is GetType(KPIViewer)
+                Dim objKPIViewer As KPIViewer = CType(objPanelType.Tag, KPIViewer)
                 Dim objCube As Cube = objKPIViewer.Cube
                 If objCube IsNot Nothing Then
                     Dim objSource As KPIViewerSource = New KPIViewerSource(objKPIViewer)
@@ -498,8 +498,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(PivotQuery)
-                Dim objQuery As PivotQuery = CType(objPanelType.Content, PivotQuery)
+            Case objPanelType.Tag.GetType() Is GetType(PivotQuery)
+                Dim objQuery As PivotQuery = CType(objPanelType.Tag, PivotQuery)
                 Dim objCube As Cube = objQuery.Cube
                 If objCube IsNot Nothing Then
                     Dim objSource As PivotTable = New PivotTable(objQuery)
@@ -512,8 +512,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(DAXQuery)
-                Dim objQuery As DAXQuery = CType(objPanelType.Content, DAXQuery)
+            Case objPanelType.Tag.GetType() Is GetType(DAXQuery)
+                Dim objQuery As DAXQuery = CType(objPanelType.Tag, DAXQuery)
                 Dim objCube As Cube = objQuery.Cube
                 If objCube IsNot Nothing Then
                     Dim objSource As DAXTable = New DAXTable(objQuery)
@@ -528,12 +528,12 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(SQLTable)
-                Dim objContent As SQLTable = CType(objPanelType.Content, SQLTable)
+            Case objPanelType.Tag.GetType() Is GetType(SQLTable)
+                Dim objContent As SQLTable = CType(objPanelType.Tag, SQLTable)
                 ' In Runtime mode a SQLTable content adds nothing. Only Design mode places a
                 ' view; any other usage mode also leaves the panel empty.
-                If objPanelType.UsageMode = QueryUsageMode.Runtime Then
-                ElseIf objPanelType.UsageMode = QueryUsageMode.Design Then
+                If objPanelType.QueryUsageMode = QueryUsageMode.Runtime Then
+                ElseIf objPanelType.QueryUsageMode = QueryUsageMode.Design Then
                     ' A control can have only one parent, so adding the stored SQLTable itself
                     ' would reparent it. The clone is placed instead and the stored instance
                     ' is left untouched.
@@ -546,9 +546,9 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdPivotGraph)
-                Dim objGraph As PivotGraph = CType(objPanelType.Content, PivotGraph)
-                Dim strPanelName As String = CType(objPanelType.Content, PivotGraph).PanelName
+            Case objPanelType.Tag.GetType() Is GetType(AdomdPivotGraph)
+                Dim objGraph As PivotGraph = CType(objPanelType.Tag, PivotGraph)
+                Dim strPanelName As String = CType(objPanelType.Tag, PivotGraph).PanelName
                 ' Return ends the whole method, not just this case. Nothing follows the
                 ' Select, so the effect is the same as skipping the branch. A graph needs both
                 ' an owner document and a non-empty PanelName naming the panel whose table it
@@ -594,9 +594,9 @@ Partial Public MustInherit Class CVReportSheet
                     End Select
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdPivotGraph3D)
-                Dim objGraph As PivotGraph3D = CType(objPanelType.Content, PivotGraph3D)
-                Dim strPanelName As String = CType(objPanelType.Content, PivotGraph3D).PanelName
+            Case objPanelType.Tag.GetType() Is GetType(AdomdPivotGraph3D)
+                Dim objGraph As PivotGraph3D = CType(objPanelType.Tag, PivotGraph3D)
+                Dim strPanelName As String = CType(objPanelType.Tag, PivotGraph3D).PanelName
                 If mvarOwnerDocument Is Nothing Then Return
                 If String.IsNullOrEmpty(strPanelName) Then Return
                 ' The source panel is found by name, as for the 2D graph.
@@ -621,8 +621,8 @@ Partial Public MustInherit Class CVReportSheet
                     End Select
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(RankQuadrantGraph)
-                Dim strPanelName As String = CType(objPanelType.Content, RankQuadrantGraph).PanelName
+            Case objPanelType.Tag.GetType() Is GetType(RankQuadrantGraph)
+                Dim strPanelName As String = CType(objPanelType.Tag, RankQuadrantGraph).PanelName
                 If mvarOwnerDocument Is Nothing Then Return
                 If String.IsNullOrEmpty(strPanelName) Then Return
                 ' The source panel is found by name. Only a rank trend table there can feed
@@ -645,12 +645,12 @@ Partial Public MustInherit Class CVReportSheet
                     End Select
                 End If
 
-            Case objPanelType.Content.GetType() Is GetType(AdomdPivotTable)
-                Dim objContent As AdomdPivotTable = CType(objPanelType.Content, AdomdPivotTable)
+            Case objPanelType.Tag.GetType() Is GetType(AdomdPivotTable)
+                Dim objContent As AdomdPivotTable = CType(objPanelType.Tag, AdomdPivotTable)
                 ' Both paths need Runtime mode on the panel. The content's own UsageMode then
                 ' picks the SmartTable overload: Runtime calls CreateSmartTable(), any other
                 ' mode calls CreateSmartTable(True).
-                If objPanelType.UsageMode = QueryUsageMode.Runtime Then
+                If objPanelType.QueryUsageMode = QueryUsageMode.Runtime Then
                     Dim objSmartTable As SmartTable = Nothing
                     If objContent.UsageMode = QueryUsageMode.Runtime Then
                         objSmartTable = objContent.CreateSmartTable()
@@ -670,7 +670,7 @@ Partial Public MustInherit Class CVReportSheet
                             MySmartPanel.Controls.Add(objSource)
                         End If
                     End If
-                ElseIf objPanelType.UsageMode = QueryUsageMode.Design Then
+                ElseIf objPanelType.QueryUsageMode = QueryUsageMode.Design Then
                     ' Design mode builds the pivot table straight from the content, with no
                     ' SmartTable in between.
                     Dim objSource As PivotTable = New PivotTable(objContent)

@@ -1,7 +1,32 @@
+Imports Cydalio.Win.Controls
 ''' <summary>
 ''' The sheet's own ways of running a panel and telling its owner, as its pieces call them.
 ''' </summary>
 Partial Public MustInherit Class CVReportSheet
+
+    ''' <summary>
+    ''' The document (CVMultiReport) this sheet belongs to, as the constructor receives it.
+    ''' </summary>
+    Protected mvarOwnerDocument As CVMultiReport
+
+    Public Overridable ReadOnly Property OwnerDocument() As CVMultiReport
+        Get
+            Return mvarOwnerDocument
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Lays out again the panels of the groups that hold graphs (named with GRAPH_PANEL_VIEWER at
+    ''' the end) once the sheet's groups are built.
+    ''' </summary>
+    Protected Overridable Sub OrganizeChartsPanels()
+        For Each MyViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+            If Not String.IsNullOrEmpty(MyViewer.Name) AndAlso MyViewer.Name.EndsWith(GRAPH_PANEL_VIEWER) _
+                    AndAlso MyViewer.SmartPanels.Count > 1 Then
+                MyViewer.ArrangePanels()
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' Runs the query of the panel (handed to BeginInvoke through CVExecuteSmartPanel).

@@ -9,7 +9,7 @@ Public Interface IBaseDocument
     ReadOnly Property SolutionFile() As Cydalio.Solutions.SolutionFile
     ReadOnly Property IsSheetDeletable() As Boolean
     ReadOnly Property CVReportSheets() As C1.Win.C1Command.C1DockingTabPages
-    Sub OnRaiseCurrentEvent(ByVal MyProperty As CVMultiReport.CVDocumentEvents, ByRef MyData As Object)
+    Sub OnRaiseCurrentEvent(ByVal MyProperty As CVDocumentEvents, ByRef MyData As Object)
     ReadOnly Property CurrentSolution() As Cydalio.Solutions.Solution
     Function GetSheetByPanelID(ByVal MyId As String) As CVReportSheet
     Function GetPanelByID(ByVal MyId As String) As Cydalio.Win.Controls.SmartPanel

@@ -26,14 +26,14 @@ Partial Public MustInherit Class CVReportSheet
 
         mvarMainPanel = New SmartPanelGrouper
         ' Any other direction leaves the grouper's starting direction unchanged.
-        Select Case mvarReportSheetType.PanelDirection
+        Select Case mvarReportSheetType.Direction
             Case Cydalio.Solutions.PanelDirection.Vertical
                 mvarMainPanel.PanelDirection = SmartPanelGrouper.PanelDirectionEnum.Vertical
             Case Cydalio.Solutions.PanelDirection.Horizontal
                 mvarMainPanel.PanelDirection = SmartPanelGrouper.PanelDirectionEnum.Horizontal
         End Select
         mvarMainPanel.Dock = System.Windows.Forms.DockStyle.Fill
-        mvarMainPanel.SplitterWidth = 3
+        mvarMainPanel.SplitterbarSize = 3
         mvarMainPanel.Owner = Me
         ' The color schema is copied once here, when the sheet is constructed.
         mvarMainPanel.ColorSchema = Me.ColorSchema
@@ -60,7 +60,7 @@ Partial Public MustInherit Class CVReportSheet
                 mvarMainPanel = New SmartPanelGrouper
                 mvarMainPanel.Dock = System.Windows.Forms.DockStyle.Fill
                 mvarMainPanel.PanelDirection = SmartPanelGrouper.PanelDirectionEnum.Vertical
-                mvarMainPanel.SplitterWidth = 3
+                mvarMainPanel.SplitterbarSize = 3
                 mvarMainPanel.Owner = Me
                 Me.Controls.Add(mvarMainPanel)
             End If
@@ -79,8 +79,8 @@ Partial Public MustInherit Class CVReportSheet
 
         ' A missing or empty definition leaves the sheet with only the main panel.
         If Me.ReportSheetType Is Nothing Then Exit Sub
-        If Me.ReportSheetType.ReportGroups Is Nothing Then Exit Sub
-        If Me.ReportSheetType.ReportGroups.Count = 0 Then Exit Sub
+        If Me.ReportSheetType.ReportGroupTypes Is Nothing Then Exit Sub
+        If Me.ReportSheetType.ReportGroupTypes.Count = 0 Then Exit Sub
 
         ' Each level shares 100 percent. Only sizes in 1..100 are applied and subtracted from
         ' this remainder. For example, groups sized 30, 30 and 0 leave 40 for the last group.
@@ -89,9 +89,9 @@ Partial Public MustInherit Class CVReportSheet
         '-------------------------------
         ' Create one viewer by report group
         '---------------------------------
-        For Each iRptGrpType In Me.ReportSheetType.ReportGroups
+        For Each iRptGrpType In Me.ReportSheetType.ReportGroupTypes
             vPanel = New SmartPanelViewer
-            vPanel.Name = iRptGrpType.Name
+            vPanel.Name = iRptGrpType.ID
             vPanel.ColorSchema = Me.ColorSchema
 
             ' Sizes of zero, below zero or above 100 are not applied and do not reduce the
@@ -150,15 +150,15 @@ Partial Public MustInherit Class CVReportSheet
 
         iReportGroupType = CType(MyViewer.Tag, ReportGroupType)
 
-        If iReportGroupType.ReportPanels Is Nothing Then Exit Sub
-        If iReportGroupType.ReportPanels.Count <= 0 Then Exit Sub
+        If iReportGroupType.ReportPanelTypes Is Nothing Then Exit Sub
+        If iReportGroupType.ReportPanelTypes.Count <= 0 Then Exit Sub
 
         '----------------------------------------------
         ' Adjust Percentage to have no rest
         '----------------------------------------------
         i = 100
 
-        For Each iReportPanelType In iReportGroupType.ReportPanels
+        For Each iReportPanelType In iReportGroupType.ReportPanelTypes
             '----------------------------------------
             ' Create the SmartPanel
             '----------------------------------------
@@ -168,11 +168,11 @@ Partial Public MustInherit Class CVReportSheet
             ' Create Header
             '----------------------------------------
             iSmartHeader = New CPHeader()
-            iSmartHeader.BackColor = SystemColors.Control
+            iSmartHeader.BackColor1 = SystemColors.Control
             iSmartHeader.BorderWidth = 3
 
-            If Not String.IsNullOrEmpty(iReportPanelType.Name) Then
-                iSmartHeader.Text = iReportPanelType.Name
+            If Not String.IsNullOrEmpty(iReportPanelType.Text) Then
+                iSmartHeader.Text = iReportPanelType.Text
             Else
                 iSmartHeader.Text = "Panel"
             End If
@@ -186,13 +186,13 @@ Partial Public MustInherit Class CVReportSheet
             '----------------------------------------
             If mvarCurrentPanel Is Nothing Then
                 mvarCurrentPanel = iSmartPanel
-                mvarCurrentPanel.IsCurrent = True
+                mvarCurrentPanel.IsActive = True
             End If
 
             ' The panel keeps the raw name even when the header falls back to "Panel".
-            iSmartPanel.Name = iReportPanelType.Name
+            iSmartPanel.Name = iReportPanelType.Text
             iSmartPanel.Visible = True
-            iSmartPanel.Controls.Add(iSmartHeader)
+            iSmartPanel.CPHeaders.Add(iSmartHeader)
 
             If iReportPanelType.Size > 0 AndAlso iReportPanelType.Size <= 100 Then
                 iSmartPanel.PanelPercent = iReportPanelType.Size
