@@ -98,7 +98,7 @@ Partial Public Class OlapReportBuilder
     End Sub
 
 
-    Public Sub InitialiseExplorers() Implements Cydalio.Win.OLAP.IPivotTableEvents.InitialiseExplorers
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
     End Sub
 
 
@@ -109,7 +109,7 @@ Partial Public Class OlapReportBuilder
 
 #Region " Methods Initialize "
 
-    Public Sub InitialiseRibbon() Implements Cydalio.Win.OLAP.IPivotTableEvents.InitialiseRibbon
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
     End Sub
 
     ''' <summary>
@@ -136,7 +136,7 @@ Partial Public Class OlapReportBuilder
     ''' Licence and colour scheme are passed through from MainApplication rather than held by
     ''' this form.
     ''' </summary>
-    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements Cydalio.Common.IColorSchema.License
+    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
         Get
             Return Me.MainApplication.License
         End Get

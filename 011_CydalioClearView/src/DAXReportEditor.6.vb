@@ -342,7 +342,7 @@ Partial Public Class DAXReportEditor
         End Set
     End Property
 
-    Public ReadOnly Property License As Common.Constants.LicenseEnum Implements ISuperToolTip.License
+    Public ReadOnly Property License As Common.Constants.LicenseEnum
         Get
             Return mvarSuperToolTip.License
         End Get

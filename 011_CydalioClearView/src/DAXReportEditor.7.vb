@@ -59,19 +59,19 @@ Partial Public Class DAXReportEditor
 
     End Sub
 
-    Public ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IColorSchema.ImageList32
+    Public ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList32
         Get
             Return oColorSchema.ImageList32
         End Get
     End Property
 
-    Public ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IColorSchema.ImageList16
+    Public ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList16
         Get
             Return oColorSchema.ImageList16
         End Get
     End Property
 
-    Public ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IColorSchema.ImageList24
+    Public ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList24
         Get
             Return oColorSchema.ImageList24
         End Get

@@ -176,7 +176,7 @@ Partial Public Class DataOlapReport
         If ShiftRight Is Nothing Then ShiftRight = New ToolStripMenuItem(ShiftRightMenuItem)
         If RemoveMemberMenu Is Nothing Then RemoveMemberMenu = New ToolStripMenuItem(RemoveMenuItem)
     End Sub
-    Public Sub AdjustColorSchema() Implements IColorSchema.AdjustColorSchema
+    Public Sub AdjustColorSchema()
         ' An unlisted scheme leaves the current colours unchanged.
         Select Case DefaultColorScheme
             Case ColorSchemaEnum.Yellow

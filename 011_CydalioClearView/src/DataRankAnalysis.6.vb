@@ -19,7 +19,7 @@ Partial Public Class DataRankAnalysis
   ''' Any scheme not listed leaves the current colours unchanged. Black and Silver set the same
   ''' grey background and dark grey grid lines.
   ''' </summary>
-  Public Sub AdjustColorSchema() Implements Common.IColorSchema.AdjustColorSchema
+  Public Sub AdjustColorSchema()
     Select Case Me.ColorSchema
       Case ColorSchemaEnum.Green
         Me.BackColor = System.Drawing.Color.Honeydew

@@ -19,7 +19,7 @@ Partial Public Class OlapReportBuilder
     Implements Cydalio.Common.IColorSchema
     Implements Cydalio.Common.IImageList
 
-    Public ReadOnly Property Caller() As IPowerPanel
+    Public ReadOnly Property Caller() As IPowerPanel Implements IDesignOlapReport.Caller
         Get
             Return mvarCaller
         End Get
@@ -125,7 +125,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property DimensionsSource() As DimOlapReport Implements IDesignOlapReport.DimensionsSource
+    Public ReadOnly Property DimensionsSource() As DimOlapReport
         Get
 
             ' Each designer panel below is created on first read and then reused, so its colour
@@ -145,7 +145,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property MeasureSource() As DimOlapReport Implements IDesignOlapReport.MeasureSource
+    Public ReadOnly Property MeasureSource() As DimOlapReport
         Get
 
             If Me.MeasureOlapReportObject Is Nothing Then
@@ -165,7 +165,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property NamedSetSource() As DimOlapReport Implements IDesignOlapReport.NamedSetSource
+    Public ReadOnly Property NamedSetSource() As DimOlapReport
 
         Get
 
@@ -185,7 +185,7 @@ Partial Public Class OlapReportBuilder
 
     End Property
 
-    Public ReadOnly Property RowData() As DataOlapReport Implements IDesignOlapReport.RowData
+    Public ReadOnly Property RowData() As DataOlapReport
 
         Get
 
@@ -199,7 +199,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property ColumnData() As DataOlapReport Implements IDesignOlapReport.ColumnData
+    Public ReadOnly Property ColumnData() As DataOlapReport
 
         Get
             If mvarColumnData Is Nothing Then
@@ -212,7 +212,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property FilterData() As DataOlapReport Implements IDesignOlapReport.FilterData
+    Public ReadOnly Property FilterData() As DataOlapReport
         Get
             If mvarFilterData Is Nothing Then
                 mvarFilterData = New DataOlapReport(Me, DataOlapReportEnum.FilterData)
@@ -223,7 +223,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property RowData_Subcube() As DataOlapReport Implements IDesignOlapReport.RowData_Subcube
+    Public ReadOnly Property RowData_Subcube() As DataOlapReport
         Get
             If mvarRowData_Subcube Is Nothing Then
                 mvarRowData_Subcube = New DataOlapReport(Me, DataOlapReportEnum.RowData_Subcube)
@@ -234,7 +234,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property ColumnData_Subcube() As DataOlapReport Implements IDesignOlapReport.ColumnData_Subcube
+    Public ReadOnly Property ColumnData_Subcube() As DataOlapReport
         Get
             If mvarColumnData_Subcube Is Nothing Then
                 mvarColumnData_Subcube = New DataOlapReport(Me, DataOlapReportEnum.ColumnData_Subcube)
@@ -245,7 +245,7 @@ Partial Public Class OlapReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property FilterData_Subcube() As DataOlapReport Implements IDesignOlapReport.FilterData_Subcube
+    Public ReadOnly Property FilterData_Subcube() As DataOlapReport
         Get
             If mvarFilterData_Subcube Is Nothing Then
                 mvarFilterData_Subcube = New DataOlapReport(Me, DataOlapReportEnum.FilterData_Subcube)
@@ -257,7 +257,7 @@ Partial Public Class OlapReportBuilder
 
     End Property
 
-    Public ReadOnly Property RowFunctionOlapReport() As FunctionOlapReport Implements IDesignOlapReport.RowFunctionOlapReport
+    Public ReadOnly Property RowFunctionOlapReport() As FunctionOlapReport
         Get
             If mvarRowFunctionOlapReport Is Nothing Then
                 ' The row function list is tied to the RowData slot, and its functions load after
@@ -275,7 +275,7 @@ Partial Public Class OlapReportBuilder
 
     End Property
 
-    Public ReadOnly Property ColumnFunctionOlapReport() As FunctionOlapReport Implements IDesignOlapReport.ColumnFunctionOlapReport
+    Public ReadOnly Property ColumnFunctionOlapReport() As FunctionOlapReport
 
         Get
 
@@ -305,7 +305,7 @@ Partial Public Class OlapReportBuilder
     ''' <summary>
     ''' This checks for the pivot table without creating it, unlike reading PivotTable.
     ''' </summary>
-    Public ReadOnly Property IsPivotTableAvailable() As Boolean Implements IPivotTableEvents.IsCubeAvailable
+    Public ReadOnly Property IsPivotTableAvailable() As Boolean
         Get
             Return Not Me.OlapReportPivotTableObject Is Nothing
 

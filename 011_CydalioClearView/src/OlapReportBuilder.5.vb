@@ -95,7 +95,7 @@ Partial Class OlapReportBuilder
         End Try
     End Sub
 
-    Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
+    Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube Implements IDesignOlapReport.Cube
         Get
             Return mvarCube
         End Get

@@ -19,7 +19,7 @@ Partial Public Class OlapReportBuilder
 #Region "Private Functions"
 
 
-    Public Sub UpdateData(Optional ByVal Myrecord As Boolean = False)
+    Public Sub UpdateData(Optional ByVal Myrecord As Boolean = False) Implements IDesignOlapReport.UpdateData
 
         Dim myValue As String
         Dim ParserObj As Cydalio.OlapParser.ParserObject

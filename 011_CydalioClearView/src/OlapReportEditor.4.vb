@@ -88,7 +88,7 @@ Partial Public Class OlapReportEditor
         End Get
     End Property
 
-    Public Overridable ReadOnly Property PivotTable() As PivotTable
+    Public Overridable ReadOnly Property PivotTable() As PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
         Get
             If RootPivotTable IsNot Nothing Then
                 Return RootPivotTable

@@ -246,7 +246,7 @@ Partial Public Class OlapReportEditor
         End Set
     End Property
 
-    Public ReadOnly Property License() As LicenseEnum Implements Cydalio.Common.ISuperToolTip.License
+    Public ReadOnly Property License() As LicenseEnum
         Get
             Return TooltipHelper.License
         End Get

@@ -79,11 +79,11 @@ Partial Public Class OlapReportEditor
     End Sub
 
 
-    Public Sub InitialiseExplorers() Implements Cydalio.Win.OLAP.IPivotTableEvents.InitialiseExplorers
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
 
     End Sub
 
-    Public Sub InitialiseRibbon() Implements Cydalio.Win.OLAP.IPivotTableEvents.InitialiseRibbon
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
 
     End Sub
 

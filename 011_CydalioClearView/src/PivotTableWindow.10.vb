@@ -55,7 +55,7 @@ Partial Public Class PivotTableWindow
     ''' the reference value, segment counts, distribution, colours and ranges in that order,
     ''' because each step reads values set by the one before.
     ''' </summary>
-    Private Sub InitialiseDistribution() Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.InitialiseDistribution
+    Private Sub InitialiseDistribution()
 
         Dim stats As DescriptiveStatistics
         Dim analysis As Cydalio.Olap.Data.IDistributionAnalysis

@@ -206,7 +206,7 @@ Partial Public Class PivotTableWindow
     ''' <summary>
     ''' Returns Nothing unless the selected-measure button's Tag is exactly a PivotMeasure.
     ''' </summary>
-    Public ReadOnly Property Segmentation As Cydalio.Olap.Data.Segmentation Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.Segmentation
+    Public ReadOnly Property Segmentation As Cydalio.Olap.Data.Segmentation
         Get
             If RSBSegSelectedMeasure.Tag Is Nothing Then
                 Return Nothing

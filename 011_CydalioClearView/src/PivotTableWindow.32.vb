@@ -48,7 +48,7 @@ Partial Public Class PivotTableWindow
     ''' Gives the measure stored in the split button's Tag, or Nothing when the button or Tag is
     ''' missing.
     ''' </summary>
-    Public ReadOnly Property SegmentationMeasure() As Cydalio.Olap.Data.PivotMeasure Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.PivotMeasure
+    Public ReadOnly Property SegmentationMeasure() As Cydalio.Olap.Data.PivotMeasure
         Get
             If Not (Me.RSBSegSelectedMeasure Is Nothing) Then
                 If Not (Me.RSBSegSelectedMeasure.Tag Is Nothing) Then

@@ -109,7 +109,7 @@ Partial Public Class PivotTableWindow
     ''' or an image index outside ImageListLarge) skips every later image assignment and is silently
     ''' ignored. The rest of the setup still runs.
     ''' </summary>
-    Friend Sub InitialiseControls() Implements IStatusBar.InitialiseControls
+    Friend Sub InitialiseControls()
         Dim myAssembly As System.Reflection.Assembly
         Dim imageStream As Stream
         Dim icoMain As System.Drawing.Icon = Nothing

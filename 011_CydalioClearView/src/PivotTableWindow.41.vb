@@ -186,7 +186,7 @@ Partial Public Class PivotTableWindow
     End Property
 
 
-    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements Cydalio.Common.IColorSchema.License
+    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
         Get
             Return Me._C1ToolTip.License
         End Get

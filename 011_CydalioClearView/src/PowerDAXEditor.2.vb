@@ -230,7 +230,7 @@ Partial Public Class PowerDAXEditor
 		End Get
 	End Property
 
-	Public ReadOnly Property DAXFunctionSource() As Cydalio.Win.OLAP.DAXFunctionSource Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXFunctionSource
+	Public ReadOnly Property DAXFunctionSource() As Cydalio.Win.OLAP.DAXFunctionSource
 		Get
 			' Built once and cached. The function types selected at first access decide its
 			' content, and later selection changes do not rebuild it while the cached instance

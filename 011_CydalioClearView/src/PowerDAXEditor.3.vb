@@ -23,7 +23,7 @@ Partial Public Class PowerDAXEditor
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IStatusBar, IDAXTableEvents, ISuperToolTip, ILicense, IColorSchema, IImageList
 
-    Overloads ReadOnly Property DAXTable() As DAXTable
+    Overloads ReadOnly Property DAXTable() As DAXTable Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXTable
         Get
 
             Dim PivotStyle As PivotStyle

@@ -222,7 +222,7 @@ Partial Public Class PowerMDXDesigner
     ''' This index is 1-based: with 3 entries, index 1 disables First and Previous, and index 3
     ''' disables Next and Last.
     ''' </summary>
-    Public ReadOnly Property CurrentHistoryIndex() As Integer Implements IPivotTableEvents.CurrentHistoryIndex
+    Public ReadOnly Property CurrentHistoryIndex() As Integer Implements Cydalio.Solutions.IQueryHistory.CurrentHistoryIndex
         Get
 
             Return Me.mvarCurrentHistoryIndex
@@ -230,7 +230,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property PivotHistories() As PivotHistories Implements IPivotTableEvents.PivotHistories
+    Public ReadOnly Property PivotHistories() As PivotHistories Implements Cydalio.Solutions.IQueryHistory.PivotHistories
         Get
 
 
@@ -244,7 +244,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property IsHistoryOn() As Boolean Implements IPivotTableEvents.IsHistoryOn
+    Public ReadOnly Property IsHistoryOn() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsHistoryOn
         Get
 
             Return Me.mvarHistoryOn
@@ -252,7 +252,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements IPivotTableEvents.IsMoveFirstEnabled
+    Public ReadOnly Property IsMoveFirstEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveFirstEnabled
         Get
 
             ' With fewer than two entries there is nowhere to move, whatever the index.
@@ -265,7 +265,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements IPivotTableEvents.IsMovePreviousEnabled
+    Public ReadOnly Property IsMovePreviousEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMovePreviousEnabled
         Get
 
             If Me.PivotHistories.Count > 1 Then
@@ -277,7 +277,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements IPivotTableEvents.IsMoveNextEnabled
+    Public ReadOnly Property IsMoveNextEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveNextEnabled
         Get
 
             If Me.PivotHistories.Count > 1 Then
@@ -289,7 +289,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements IPivotTableEvents.IsMoveLastEnabled
+    Public ReadOnly Property IsMoveLastEnabled() As Boolean Implements Cydalio.Solutions.IQueryHistory.IsMoveLastEnabled
         Get
             If Me.PivotHistories.Count > 1 Then
                 Return Me.CurrentHistoryIndex < Me.PivotHistories.Count
@@ -299,7 +299,7 @@ Partial Public Class PowerMDXDesigner
         End Get
     End Property
 
-    Public Sub MoveFirst() Implements IPivotTableEvents.MoveFirst
+    Public Sub MoveFirst() Implements Cydalio.Solutions.IQueryHistory.MoveFirst
 
         ' Zero or one entry makes this a no-op.
         If Me.PivotHistories.Count <= 1 Then Return

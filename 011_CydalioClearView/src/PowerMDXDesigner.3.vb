@@ -105,13 +105,13 @@ Partial Public Class PowerMDXDesigner
     ''' Reads the field, not the PivotTable property, so checking availability never creates the
     ''' pivot table as a side effect.
     ''' </summary>
-    Public ReadOnly Property IsPivotTableAvailable() As Boolean Implements IPivotTableEvents.IsPivotTableAvailable
+    Public ReadOnly Property IsPivotTableAvailable() As Boolean
         Get
             Return Me.mvarPivotTable IsNot Nothing
         End Get
     End Property
 
-    Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable
+    Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
         Get
             ' Built on first access and cached. Every panel getter passes this property to Init,
             ' so whichever panel is read first also builds the pivot table and attaches it to the

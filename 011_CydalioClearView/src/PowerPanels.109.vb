@@ -117,7 +117,7 @@ Partial Public Class PowerPanels
         End Get
     End Property
 
-    Public ReadOnly Property IPivotStyle() As Cydalio.Olap.Data.IPivotStyle Implements IPivotTableEvents.IPivotStyle, IDistributionAnalysisEvents.IPivotStyle, IDAXTableEvents.IPivotStyle, ISQLTableEvents.IPivotStyle, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.IPivotStyle
+    Public ReadOnly Property IPivotStyle() As Cydalio.Olap.Data.IPivotStyle
         Get
             If Me.ActivePivotTableControl IsNot Nothing Then
                 Return CType(Me.ActivePivotTableControl, Cydalio.Olap.Data.IPivotStyle)

@@ -55,7 +55,7 @@ Partial Public Class PowerPanels
     End Property
 
 #End Region
-    Public ReadOnly Property PivotGraph() As PivotGraph Implements IPivotTableEvents.PivotGraph, IDistributionAnalysisEvents.PivotGraph, IRankTrendTableEvents.PivotGraph
+    Public ReadOnly Property PivotGraph() As PivotGraph Implements Cydalio.Win.OLAP.IPivotGraphEvents.PivotGraph
         Get
             ' Nothing when no report sheet is active, so callers must check before drawing charts.
             Dim objReportSheet As CVReportSheet = GetActiveReportSheet()
@@ -65,7 +65,7 @@ Partial Public Class PowerPanels
             Return Nothing
         End Get
     End Property
-    Public ReadOnly Property PivotGraph3D() As PivotGraph3D Implements IPivotTableEvents.PivotGraph3D, IRankTrendTableEvents.PivotGraph3D, IDistributionAnalysisEvents.PivotGraph3D
+    Public ReadOnly Property PivotGraph3D() As PivotGraph3D Implements Cydalio.Win.OLAP.IPivotGraph3DEvents.PivotGraph3D
         Get
             Dim objReportSheet As CVReportSheet = GetActiveReportSheet()
             If Not objReportSheet Is Nothing Then
@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
             End If
         End Get
     End Property
-    Public ReadOnly Property ImageList32() As ImageList Implements IPivotTableEvents.ImageList32, IDistributionAnalysisEvents.ImageList32, IDAXTableEvents.ImageList32, ISQLTableEvents.ImageList32, IRankTrendTableEvents.ImageList32, IPowerPanel.ImageList32
+    Public ReadOnly Property ImageList32() As ImageList Implements IPowerPanel.ImageList32
         Get
             ' Depth and size are set before the list is handed out, because changing either later
             ' clears any images already added; images added must be 32x32.
@@ -87,7 +87,7 @@ Partial Public Class PowerPanels
             Return mvarImageList32
         End Get
     End Property
-    Public ReadOnly Property ImageList16() As ImageList Implements IPivotTableEvents.ImageList16, IDistributionAnalysisEvents.ImageList16, IDAXTableEvents.ImageList16, IRankTrendTableEvents.ImageList16, ISQLTableEvents.ImageList16, IPowerPanel.ImageList16
+    Public ReadOnly Property ImageList16() As ImageList Implements IPowerPanel.ImageList16
         Get
             ' Fixed at 16x16 and 16-bit depth on first access; images added must match this size.
             If mvarImageList16 Is Nothing Then
@@ -99,7 +99,7 @@ Partial Public Class PowerPanels
             Return mvarImageList16
         End Get
     End Property
-    Public ReadOnly Property ImageList24() As ImageList Implements IPivotTableEvents.ImageList24, IDAXTableEvents.ImageList24, IPowerPanel.ImageList24
+    Public ReadOnly Property ImageList24() As ImageList Implements IPowerPanel.ImageList24
         Get
             ' Fixed at 24x24 and 24-bit depth on first access; images added must match this size.
             If mvarImageList24 Is Nothing Then

@@ -57,7 +57,7 @@ Partial Public Class PowerPanels
         End Set
     End Property
 
-    Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip
+    Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements Cydalio.Common.ISuperToolTip.C1SuperTooltip
         Get
             ' Callers must handle Nothing here, because the tooltip is not built before the
             ' form's window handle exists.

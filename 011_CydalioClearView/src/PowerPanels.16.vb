@@ -9,7 +9,7 @@ Partial Public Class PowerPanels
     ''' The selected measure's analysis, or Nothing when there is no pivot table, cube, measure or
     ''' PivotMeasure tag.
     ''' </summary>
-    Public ReadOnly Property DistributionAnalysis() As Olap.Data.IDistributionAnalysis
+    Public ReadOnly Property DistributionAnalysis() As Olap.Data.IDistributionAnalysis Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.DistributionAnalysis
         Get
             Dim MyDistributionAnalysis As PivotTable
 

@@ -150,7 +150,7 @@ Partial Public Class PowerPanels
   ''' exactly a RibbonButton whose Tag is exactly a PivotMeasure; anything else is ignored.
   ''' </summary>
   Private Sub OnEditDistribution(ByVal MySender As Object, ByVal e As System.EventArgs) _
-      Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.OnEditDistribution, Cydalio.Win.OLAP.IDAXTableEvents.OnEditDistribution
+
     Dim MyButton As C1.Win.C1Ribbon.RibbonButton
     Dim MyDistributionMeasure As PivotMeasure
 
@@ -176,7 +176,7 @@ Partial Public Class PowerPanels
   ''' checks as the edit handler.
   ''' </summary>
   Private Sub OnRemoveDistribution(ByVal MySender As Object, ByVal e As System.EventArgs) _
-       Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.OnRemoveDistribution, Cydalio.Win.OLAP.IDAXTableEvents.OnRemoveDistribution
+
     Dim MyButton As C1.Win.C1Ribbon.RibbonButton
     Dim MyDistributionMeasure As PivotMeasure
     Dim MyPivotTable As PivotTable

@@ -169,7 +169,7 @@ Partial Public Class PowerPanels
     ''' <summary>
     ''' Returns Nothing when there is no current sheet or the sheet has no DAX table.
     ''' </summary>
-    Public ReadOnly Property DAXTable() As DAXTable
+    Public ReadOnly Property DAXTable() As DAXTable Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXTable
         Get
             Dim MySheet As CVReportSheet
             MySheet = CurrentSheet

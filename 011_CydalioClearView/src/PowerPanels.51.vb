@@ -30,7 +30,7 @@ Partial Public Class PowerPanels
     ''' asks open pages, other open forms and the explorers to do the same. Calling it again is
     ''' harmless, since every step only overwrites text.
     ''' </summary>
-    Public Sub ResetLanguage()
+    Public Sub ResetLanguage() Implements Cydalio.Common.ILocalization.ResetLanguage
         Dim tabPage As C1.Win.C1Command.C1DockingTabPage
         Dim localizationType As Type
         Dim openForm As Object

@@ -14,7 +14,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Property Languages() As Constants.LanguageEnum
+    Public Property Languages() As Constants.LanguageEnum Implements Cydalio.Common.ILocalization.Languages
         Get
             Return mvarLanguage
 

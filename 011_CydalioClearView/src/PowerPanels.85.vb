@@ -8,7 +8,7 @@ Partial Public Class PowerPanels
 
 #Region "Quardrant menus"
 
-    Public ReadOnly Property RankTrendTable() As RankTrendTable
+    Public ReadOnly Property RankTrendTable() As RankTrendTable Implements Cydalio.Win.OLAP.IRankTrendTableEvents.RankTrendTable
         Get
             ' CurrentSheet can be Nothing when no report sheet is active, so callers must handle a
             ' Nothing table.

@@ -193,7 +193,7 @@ Partial Public Class PowerPanels
     ''' <summary>
     ''' Nothing when no sheet is selected or the sheet has no data source.
     ''' </summary>
-    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.IPivotTableEvents.SQLTable
+    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
             Dim r As CVReportSheet = CType(SelectedSheet, CVReportSheet)
             If r Is Nothing Then

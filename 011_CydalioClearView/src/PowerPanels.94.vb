@@ -219,7 +219,7 @@ Partial Public Class PowerPanels
     ''' Returns Nothing when the button is missing, has no Tag, or its Tag is not exactly a
     ''' PivotMeasure.
     ''' </summary>
-    Public ReadOnly Property SegmentationMeasure() As Cydalio.Olap.Data.PivotMeasure
+    Public ReadOnly Property SegmentationMeasure() As Cydalio.Olap.Data.PivotMeasure Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.SegmentationMeasure
         Get
             If Me.RSBSegSelectedMeasure Is Nothing Then Return Nothing
             If Me.RSBSegSelectedMeasure.Tag Is Nothing Then Return Nothing

@@ -187,7 +187,7 @@ Partial Public Class PowerPanels
 
     End Property
 
-    Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable
+    Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
 
         Get
             Dim MyView As Cydalio.Win.OLAP.Source.CVReportSheet = Me.ReportSheet

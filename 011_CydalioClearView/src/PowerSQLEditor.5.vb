@@ -94,13 +94,13 @@ Partial Public Class PowerSQLEditor
         End Get
     End Property
 
-    Public Overridable ReadOnly Property IsNew As Boolean Implements Cydalio.Win.OLAP.ISQLTableEvents.IsNew
+    Public Overridable ReadOnly Property IsNew As Boolean
         Get
             Return mvarIsNew
         End Get
     End Property
 
-    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable
+    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
             If mvarSqlTable Is Nothing Then
                 ' The table is created once, on first access. DataSource must already be set,
@@ -258,7 +258,7 @@ Partial Public Class PowerSQLEditor
         End Get
     End Property
 
-    Public ReadOnly Property DBDatabase As PowerPanels.DBServers.DBDatabase
+    Public ReadOnly Property DBDatabase As Global.PowerPanels.DBServers.DBDatabase
         Get
             Dim myDatabase As PowerPanels.DBServers.DBDatabase, myIsValid As Boolean
             ' This returns Nothing under the same conditions in which DatabaseName returns an

@@ -198,7 +198,7 @@ ILocalization, ILicense, IImageList, IColorSchema
         Return False
     End Function
 
-    Public ReadOnly Property Cube As Cube Implements IDesignOlapReport.Cube, ISegmentationControlEvents.Cube
+    Public ReadOnly Property Cube As Cube Implements IDesignOlapReport.Cube
         Get
             Return mvarCube
         End Get

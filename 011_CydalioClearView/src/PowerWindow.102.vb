@@ -1,7 +1,7 @@
 Partial Public Class PowerWindow
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 #Region " IPivotTableStyle implementation "
-    Public ReadOnly Property IPivotTableStyle() As Cydalio.Win.OLAP.IPivotTableStyle Implements Cydalio.Win.OLAP.IPivotTableEvents.IPivotTableStyle, Cydalio.Win.OLAP.IRankTrendTableEvents.IPivotTableStyle, Cydalio.Win.OLAP.IDistributionAnalysisEvents.IPivotTableStyle, Cydalio.Win.OLAP.IDAXTableEvents.IPivotTableStyle, Cydalio.Win.OLAP.IPivotGraph3DEvents.IPivotTableStyle, Cydalio.Win.OLAP.IPivotGraphEvents.IPivotTableStyle
+    Public ReadOnly Property IPivotTableStyle() As Cydalio.Win.OLAP.IPivotTableStyle
         Get
             ' PivotField takes precedence over the active view. DirectCast throws
             ' InvalidCastException if the object does not implement IPivotTableStyle.
@@ -10,7 +10,7 @@ Partial Public Class PowerWindow
             Return Nothing
         End Get
     End Property
-    Public ReadOnly Property IPivotStyle() As Cydalio.Olap.Data.IPivotStyle Implements Cydalio.Win.OLAP.IPivotTableEvents.IPivotStyle, Cydalio.Win.OLAP.IRankTrendTableEvents.IPivotStyle, Cydalio.Win.OLAP.IDistributionAnalysisEvents.IPivotStyle, Cydalio.Win.OLAP.IDAXTableEvents.IPivotStyle, Cydalio.Win.OLAP.IPivotGraph3DEvents.IPivotStyle, Cydalio.Win.OLAP.IPivotGraphEvents.IPivotStyle
+    Public ReadOnly Property IPivotStyle() As Cydalio.Olap.Data.IPivotStyle
         Get
             ' Same precedence as IPivotTableStyle: PivotField first, then the active view.
             If Me.PivotField IsNot Nothing Then Return DirectCast(Me.PivotField, Cydalio.Olap.Data.IPivotStyle)
@@ -18,7 +18,7 @@ Partial Public Class PowerWindow
             Return Nothing
         End Get
     End Property
-    Public ReadOnly Property SelectedStyle() As C1.Win.C1FlexGrid.CellStyle Implements Cydalio.Common.IColorSchema.SelectedStyle
+    Public ReadOnly Property SelectedStyle() As C1.Win.C1FlexGrid.CellStyle
         Get
             ' A Nothing Tag means no style has been chosen yet.
             If Me.PivotTableStyleButton.Tag Is Nothing Then Return Nothing

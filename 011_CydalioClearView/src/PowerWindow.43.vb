@@ -208,7 +208,7 @@ Partial Public Class PowerWindow
         Me.GraphStylesExplorer.InitialiseStyles(MyGraph, PivotGraphSelectedStyleEnum.Chart)
     End Sub
 
-    Public ReadOnly Property PivotGraph3D() As Cydalio.Win.OLAP.PivotGraph3D
+    Public ReadOnly Property PivotGraph3D() As Cydalio.Win.OLAP.PivotGraph3D Implements Cydalio.Win.OLAP.IPivotGraph3DEvents.PivotGraph3D
         Get
             Dim MySheet As Cydalio.Win.OLAP.Source.CVReportSheet
             Dim MyPivotGraph3D As Cydalio.Win.OLAP.PivotGraph3D

@@ -32,7 +32,7 @@ Partial Public Class PowerWindow
 
 #Region " Properties "
 
-	Public Property Languages As LanguageEnum
+	Public Property Languages As LanguageEnum Implements Cydalio.Common.ILocalization.Languages
 
 #End Region
 

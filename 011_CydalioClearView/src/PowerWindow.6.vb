@@ -250,7 +250,7 @@ Partial Public Class PowerWindow
     ''' Returns the current object of the active report sheet as a DAXTable, or Nothing when
     ''' there is no sheet or no current object.
     ''' </summary>
-    Public ReadOnly Property DAXTable As Cydalio.Win.OLAP.DAXTable
+    Public ReadOnly Property DAXTable As Cydalio.Win.OLAP.DAXTable Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXTable
         Get
             Dim mvarSheet As Cydalio.Win.OLAP.Source.CVReportSheet
 

@@ -96,7 +96,7 @@ Partial Public Class PowerWindow
     ''' <summary>
     ''' Returns Nothing when there is no current sheet or the sheet hosts no control.
     ''' </summary>
-    Public ReadOnly Property PivotTable As Cydalio.Win.OLAP.PivotTable
+    Public ReadOnly Property PivotTable As Cydalio.Win.OLAP.PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
         Get
             Dim Sheet As Cydalio.Win.OLAP.Source.CVReportSheet = Me.CurrentSheet
             If Sheet Is Nothing Then Return Nothing

@@ -26,7 +26,7 @@ Partial Public Class PowerWindow
     ''' Returns Nothing when no report sheet is selected. If a sheet is selected, its pivot table
     ''' must be a RankTrendTable, or CType throws InvalidCastException.
     ''' </summary>
-    Public ReadOnly Property RankTrendTable() As RankTrendTable
+    Public ReadOnly Property RankTrendTable() As RankTrendTable Implements Cydalio.Win.OLAP.IRankTrendTableEvents.RankTrendTable
         Get
             Dim MyReportSheet As CVReportSheet
             Dim MySender As RankTrendTable

@@ -237,7 +237,7 @@ Partial Public Class PowerWindow
     ''' <summary>
     ''' Returns Nothing when there is no current sheet or the sheet has no query table.
     ''' </summary>
-    Public ReadOnly Property SQLTable() As Cydalio.Win.OLAP.SQLTable Implements IPivotTableEvents.SQLTable
+    Public ReadOnly Property SQLTable() As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
             Dim sheet As Cydalio.Win.OLAP.Source.CVReportSheet
 

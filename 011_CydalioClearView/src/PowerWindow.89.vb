@@ -16,13 +16,7 @@ Imports Cydalio.BIAnalysis.Segmentation
 Imports Cydalio.Connectors.Analysis
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.SQL
-Imports Cydalio.Win.OLAP.ISQLTableEvents
 Imports Cydalio.Connectors.Olap.Sources
-Imports Cydalio.Win.OLAP.IRankTrendTableEvents
-Imports Cydalio.Win.OLAP.IDistributionAnalysisEvents
-Imports Cydalio.Win.OLAP.IDAXTableEvents
-Imports Cydalio.Win.OLAP.IPivotGraph3DEvents
-Imports Cydalio.Win.OLAP.IPivotGraphEvents
 Imports Cydalio.Win.Controls.IExplorers
 Imports Cydalio.Connectors.Olap.Model
 Imports Cydalio.Win.Controls.CSharp

@@ -34,7 +34,7 @@ Partial Class PowerWindow
 #Region " Windows Form Designer generated code "
     Private RSBSegSelectedMeasure As C1.Win.C1Ribbon.RibbonSplitButton
 
-    Public ReadOnly Property SegmentationMeasure() As PivotMeasure
+    Public ReadOnly Property SegmentationMeasure() As PivotMeasure Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.SegmentationMeasure
         Get
                 If RSBSegSelectedMeasure Is Nothing Then
                     Return Nothing

@@ -188,7 +188,7 @@ Partial Public Class PowerWindow
     End Sub
 
 
-    Public ReadOnly Property ISparklineInfo As Win.OLAP.ISparklineInfo Implements IPivotGraph3DEvents.ISparklineInfo, IPivotGraphEvents.ISparklineInfo, IPivotTableEvents.ISparklineInfo
+    Public ReadOnly Property ISparklineInfo As Win.OLAP.ISparklineInfo
         Get
             Dim sp As Win.OLAP.ISparklineInfo
             ' The selected chart document takes precedence over the selected object. The result is

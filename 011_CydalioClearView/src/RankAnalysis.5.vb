@@ -58,7 +58,7 @@ Public Overridable Property ShowToolTips() As Boolean Implements ISuperToolTip.S
 
 #End Region
 #Region "IColorSchema"
-    <Browsable(False)> Public Overridable ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements Cydalio.Common.IColorSchema.License
+    <Browsable(False)> Public Overridable ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
         Get
             Return m_Settings.License
         End Get

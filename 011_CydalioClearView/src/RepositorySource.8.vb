@@ -31,7 +31,7 @@ Partial Public Class RepositorySource
 
 #Region "Report Group Procedures"
 
-    Friend Sub AddReportGroup(ByVal MyReportGroup As ReportGroup)
+    Friend Sub AddReportGroup(ByVal MyReportGroup As Global.PowerPanels.Repositories.ReportGroup)
         Dim Matched As Boolean
         Dim MyNode As TreeNode
         Dim MyClearViewReportGroup As ReportGroup
@@ -74,7 +74,7 @@ Partial Public Class RepositorySource
         End If
     End Sub
 
-    Private Sub FindParentNode(ByVal MySource As ReportGroup, Optional ByVal MyNodes As TreeNodeCollection = Nothing)
+    Private Sub FindParentNode(ByVal MySource As Global.PowerPanels.Repositories.ReportGroup, Optional ByVal MyNodes As TreeNodeCollection = Nothing)
         If MySource Is Nothing Then
             Exit Sub
         End If

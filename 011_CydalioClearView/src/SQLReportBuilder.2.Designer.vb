@@ -64,7 +64,7 @@ Partial Class SQLReportBuilder
         End Set
     End Property
 
-    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements Cydalio.Common.ISuperToolTip.License
+    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
         Get
             Return Me.Caller.License
         End Get
@@ -113,7 +113,7 @@ Partial Class SQLReportBuilder
 
     End Sub
 
-    Public Sub SetStatusBarMenus()
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
         Dim myDB As DBDatabase
 
         Me.ssSP1.Text = "(Server)"
@@ -131,11 +131,11 @@ Partial Class SQLReportBuilder
 
     End Sub
 
-    Public Sub InitialiseExplorers()
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
 
     End Sub
     
-    Public Sub InitialiseRibbon()
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
         If mvarDataSource Is Nothing Then Exit Sub
         If String.IsNullOrEmpty(mvarDataSource.ConnectionString) Then Exit Sub
 
@@ -217,7 +217,7 @@ Partial Class SQLReportBuilder
     
 #Region " SQLTable Events "
     
-    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable
+    Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
             If mvarSqlTable Is Nothing Then
                 mvarSqlTable = New Cydalio.Win.OLAP.SQLTable(Me.DataSource, Me.AllowEditSQL, Me.DataSource.DBDatabaseName)

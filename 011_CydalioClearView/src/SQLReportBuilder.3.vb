@@ -111,13 +111,13 @@ Partial Public Class SQLReportBuilder
 
     End Sub
 
-    Public ReadOnly Property SQLCommand As String Implements ISQLTableEvents.SQLCommand
+    Public ReadOnly Property SQLCommand As String
         Get
             Return DirectCast(Me.SQLEditor.Value, String)
         End Get
     End Property
 
-    Public ReadOnly Property DatabaseName As String Implements ISQLTableEvents.DatabaseName
+    Public ReadOnly Property DatabaseName As String
         Get
             Dim db As Global.PowerPanels.DBServers.DBDatabase
             If Me.DatabaseButton.Tag Is Nothing = False Then
@@ -132,13 +132,13 @@ Partial Public Class SQLReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property DialogOk As Boolean Implements ISQLTableEvents.DialogOk
+    Public ReadOnly Property DialogOk As Boolean
         Get
             Return mvarDialogOk
         End Get
     End Property
 
-    Public ReadOnly Property DBDatabase As Global.PowerPanels.DBServers.DBDatabase Implements ISQLTableEvents.DBDatabase
+    Public ReadOnly Property DBDatabase As Global.PowerPanels.DBServers.DBDatabase
         Get
             If Me.DatabaseButton.Tag Is Nothing = False AndAlso Me.DatabaseButton.Tag.GetType.BaseType Is GetType(Global.PowerPanels.DBServers.DBDatabase) Then
                 Return CType(Me.DatabaseButton.Tag, Global.PowerPanels.DBServers.DBDatabase)

@@ -31,7 +31,7 @@ Partial Class SegmentationAnalysisReportBuilder
 #End Region
 
 #Region "Properties"
-    Public ReadOnly Property NamedSetSource As DimOlapReport Implements IDesignOlapReport.NamedSetSource
+    Public ReadOnly Property NamedSetSource As DimOlapReport
         Get
             ' Built only on the first read; later reads return the same tree without reloading it.
             If ucARegTree Is Nothing Then
@@ -44,7 +44,7 @@ Partial Class SegmentationAnalysisReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property RowData As DataRankAnalysis Implements ISegmentationControlEvents.RowData
+    Public ReadOnly Property RowData As DataRankAnalysis
         Get
             ' StartUp runs on every read of this property, not only when the panel is first
             ' created.
@@ -54,7 +54,7 @@ Partial Class SegmentationAnalysisReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property MeasureData As DataRankAnalysis Implements ISegmentationControlEvents.MeasureData
+    Public ReadOnly Property MeasureData As DataRankAnalysis
         Get
             ' As with RowData, StartUp runs on every read.
             If mvarMeasureData Is Nothing Then mvarMeasureData = New DataRankAnalysis(Me, DataRankAnalyisEnum.MeasureData)
@@ -63,7 +63,7 @@ Partial Class SegmentationAnalysisReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property FilterData As DataRankAnalysis Implements ISegmentationControlEvents.FilterData
+    Public ReadOnly Property FilterData As DataRankAnalysis
         Get
             ' As with RowData, StartUp runs on every read.
             If mvarFilterData Is Nothing Then mvarFilterData = New DataRankAnalysis(Me, DataRankAnalyisEnum.FilterData)
@@ -72,7 +72,7 @@ Partial Class SegmentationAnalysisReportBuilder
         End Get
     End Property
 
-    Public Property SegmentationControl As SegmentationControl Implements IDesignOlapReport.SegmentationControl
+    Public Property SegmentationControl As SegmentationControl Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.SegmentationControl
         Set(Value As SegmentationControl)
             ucSegmentationControl = Value
         End Set
@@ -107,7 +107,7 @@ Partial Class SegmentationAnalysisReportBuilder
         End Get
     End Property
 
-    Public ReadOnly Property PivotTable As Win.OLAP.PivotTable Implements IDesignOlapReport.PivotTable
+    Public ReadOnly Property PivotTable As Win.OLAP.PivotTable
         Get
             ' This form has no pivot table, so this always returns Nothing.
             Return Nothing
@@ -120,7 +120,7 @@ Partial Class SegmentationAnalysisReportBuilder
         Return False
     End Function
 
-    Public ReadOnly Property Cube As Cube
+    Public ReadOnly Property Cube As Cube Implements IDesignOlapReport.Cube
         Get
             Return mvarCube
         End Get
@@ -128,7 +128,7 @@ Partial Class SegmentationAnalysisReportBuilder
 #End Region
 
 #Region "Public methods"
-    Public Sub UpdateData(Optional Myrecord As Boolean = False)
+    Public Sub UpdateData(Optional Myrecord As Boolean = False) Implements IDesignOlapReport.UpdateData
         Dim BState As Boolean
 
         ' The lists are emptied before being refilled, so repeated calls do not duplicate items.
@@ -162,7 +162,7 @@ Partial Class SegmentationAnalysisReportBuilder
     ''' Returns Nothing unless the user confirms the dialog. An empty name opens the editor for a
     ''' new function.
     ''' </summary>
-    Function GetParserFunction(Optional ByVal MyFunctionName As String = "") As ParserFunction Implements ISegmentationControlEvents.GetParserFunction
+    Function GetParserFunction(Optional ByVal MyFunctionName As String = "") As ParserFunction Implements IDesignOlapReport.GetParserFunction
         Dim MyFunc As ParserFunction
         Dim _FrmFunction As FormFunctions
 
@@ -188,7 +188,7 @@ Partial Class SegmentationAnalysisReportBuilder
     ''' Returns Nothing unless the user confirms the dialog. Callers should treat Nothing as "no
     ''' change".
     ''' </summary>
-    Function EditParserFunction(ByVal MyParserFunction As ParserFunction) As ParserFunction Implements ISegmentationControlEvents.EditParserFunction
+    Function EditParserFunction(ByVal MyParserFunction As ParserFunction) As ParserFunction Implements IDesignOlapReport.EditParserFunction
         Dim MyFunc As ParserFunction
 
         MyFunc = Nothing

@@ -73,21 +73,21 @@ Partial Public Class SegmentationAnalysisReportBuilder
             Return mvarSAData
         End Get
     End Property
-    Public ReadOnly Property DialogOk() As Boolean Implements IDesignOlapReport.DialogOk
+    Public ReadOnly Property DialogOk() As Boolean
         Get
             Return mvarDialogOk
         End Get
 
     End Property
 
-    Public ReadOnly Property DataSource() As Cydalio.Solutions.DataSource Implements IDesignOlapReport.DataSource
+    Public ReadOnly Property DataSource() As Cydalio.Solutions.DataSource
         Get
             Return mvarDataSource
 
         End Get
     End Property
 
-    Public ReadOnly Property ParserBuilder() As Cydalio.OlapParser.ParserBuilder Implements IDesignOlapReport.ParserBuilder
+    Public ReadOnly Property ParserBuilder() As Cydalio.OlapParser.ParserBuilder
         Get
 
             Return mvarParserBuilder
@@ -95,7 +95,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
     End Property
 
 
-    Public ReadOnly Property DimensionsSource() As DimOlapReport Implements IDesignOlapReport.DimensionsSource
+    Public ReadOnly Property DimensionsSource() As DimOlapReport
         Get
             ' Created on first read and reused afterwards, so the settings below are applied only
             ' once. ParserBuilder must already exist when this runs, since it is copied into the
@@ -110,7 +110,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
             Return mvarDimensionsSource
         End Get
     End Property
-    Public ReadOnly Property MeasureSource() As DimOlapReport Implements IDesignOlapReport.MeasureSource
+    Public ReadOnly Property MeasureSource() As DimOlapReport
         Get
 
             ' Same lazy creation as DimensionsSource: it reuses one instance and needs

@@ -164,7 +164,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
 
 
 
-    Public Sub OnRunSegmentation(ByRef MySegmentation As Olap.Data.Segmentation)
+    Public Sub OnRunSegmentation(ByRef MySegmentation As Olap.Data.Segmentation) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnRunSegmentation
 
         ' Select Case True runs only the first branch that matches. Whenever Control is set,
         ' nothing runs, even if a segmentation control is available.
@@ -177,7 +177,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
     End Sub
 
 
-    Public Sub OnResetSegmentation(ByRef MySegmentation As Olap.Data.Segmentation)
+    Public Sub OnResetSegmentation(ByRef MySegmentation As Olap.Data.Segmentation) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnResetSegmentation
 
     End Sub
 
@@ -231,7 +231,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
         End Set
     End Property
 
-    Public ReadOnly Property License As LicenseEnum Implements Cydalio.Common.IImageList.License
+    Public ReadOnly Property License As LicenseEnum
         Get
             Return m_C1SuperToolKit.LicenseType
         End Get

@@ -71,7 +71,7 @@ Partial Public Class SegmentationSegmentSource
 
     '- Reset --------------------------------------------
 
-    Sub Reset() Implements IColorSchema.Reset
+    Sub Reset()
 
         'RESET GRID
 

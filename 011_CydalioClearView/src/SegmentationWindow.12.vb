@@ -155,7 +155,7 @@ Partial Public Class SegmentationWindow
         Me.C1StatusBar1.Refresh()
     End Sub
 
-    Public Sub SetStatusBarMenus()
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
 
         ' Placeholders are set first so that values from an earlier solution are cleared when
         ' there is no solution now.
@@ -179,11 +179,11 @@ Partial Public Class SegmentationWindow
 
     End Sub
 
-    Public Sub InitialiseExplorers() Implements ISegmentationControlEvents.InitialiseExplorers
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
 
     End Sub
 
-    Public Sub InitialiseRibbon()
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
 
     End Sub
 
@@ -265,7 +265,7 @@ Partial Public Class SegmentationWindow
         End Get
     End Property
 
-    Public Property ShowToolTips() As Boolean Implements ILocalization.ShowToolTips
+    Public Property ShowToolTips() As Boolean Implements Cydalio.Common.ISuperToolTip.ShowToolTips
         Get
             ' The setter ignores its value, so this always reports _ClearView's setting.
             Return _ClearView.ShowToolTips
@@ -274,7 +274,7 @@ Partial Public Class SegmentationWindow
         End Set
     End Property
 
-    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements ILocalization.License
+    Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
         Get
             Return _ClearView.License
         End Get

@@ -18,7 +18,7 @@ Partial Public Class SegmentationWindow
  Private WithEvents mvarSegmentsGraph2DExplorer As SegementationAnalysisGraphExplorer
  Private WithEvents mvarParetoGraph2DExplorer As SegementationAnalysisGraphExplorer
 
- Public ReadOnly Property Caller As IPowerPanel
+ Public ReadOnly Property Caller As IPowerPanel Implements IDesignOlapReport.Caller
   Get
    Return mvarCaller
   End Get
@@ -103,7 +103,7 @@ Partial Public Class SegmentationWindow
   End Get
  End Property
 
- Public ReadOnly Property DimensionsSource As DimOlapReport Implements IDesignOlapReport.DimensionsSource
+ Public ReadOnly Property DimensionsSource As DimOlapReport
   Get
    If mvarDimensionsSource Is Nothing Then
     mvarDimensionsSource = New DimOlapReport(Me.Cube())
@@ -125,7 +125,7 @@ Partial Public Class SegmentationWindow
 
  End Property
 
- Public ReadOnly Property MeasureSource() As DimOlapReport Implements IDesignOlapReport.MeasureSource
+ Public ReadOnly Property MeasureSource() As DimOlapReport
   Get
    If mvarMeasureSource Is Nothing Then
     mvarMeasureSource = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.Measures)
@@ -142,7 +142,7 @@ Partial Public Class SegmentationWindow
   End Get
  End Property
 
- Public ReadOnly Property NamedSetSource As DimOlapReport Implements IDesignOlapReport.NamedSetSource
+ Public ReadOnly Property NamedSetSource As DimOlapReport
   Get
    If mvarNamedSetSource Is Nothing Then
     mvarNamedSetSource = New DimOlapReport(Me.Cube, Win.OLAP.DimensionDisplayMode.NamedSet)
@@ -159,7 +159,7 @@ Partial Public Class SegmentationWindow
   End Get
  End Property
 
- Public ReadOnly Property RowData As DataRankAnalysis Implements IDesignOlapReport.RowData
+ Public ReadOnly Property RowData As DataRankAnalysis
   Get
    If mvarRowData Is Nothing Then
     mvarRowData = New DataRankAnalysis(Me, DataRankAnalyisEnum.RowData)
@@ -172,7 +172,7 @@ Partial Public Class SegmentationWindow
   End Get
  End Property
 
- Public ReadOnly Property MeasureData As DataRankAnalysis Implements IDesignOlapReport.MeasureData
+ Public ReadOnly Property MeasureData As DataRankAnalysis
   Get
    If mvarMeasureData Is Nothing Then
     mvarMeasureData = New DataRankAnalysis(Me, DataRankAnalyisEnum.MeasureData)
@@ -184,7 +184,7 @@ Partial Public Class SegmentationWindow
   End Get
  End Property
 
- Public ReadOnly Property FilterData As DataRankAnalysis Implements IDesignOlapReport.FilterData
+ Public ReadOnly Property FilterData As DataRankAnalysis
   Get
    If mvarFilterData Is Nothing Then
     mvarFilterData = New DataRankAnalysis(Me, DataRankAnalyisEnum.FilterData)
@@ -235,7 +235,7 @@ Partial Public Class SegmentationWindow
  ''' <summary>
  ''' This window has no pivot table. IDesignOlapReport callers get Nothing here.
  ''' </summary>
- Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable Implements IDesignOlapReport.PivotTable
+ Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable
   Get
    Return Nothing
   End Get

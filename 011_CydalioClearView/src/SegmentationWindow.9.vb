@@ -9,7 +9,7 @@ Partial Public Class SegmentationWindow
 #End Region
 
 
-    Public Sub UpdateData(Optional ByVal Myrecord As Boolean = False) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.UpdateData
+    Public Sub UpdateData(Optional ByVal Myrecord As Boolean = False) Implements IDesignOlapReport.UpdateData
 
         ' Created on first call only; later calls reuse and refill this same instance.
         If mvarSAData Is Nothing Then
@@ -60,7 +60,7 @@ Partial Public Class SegmentationWindow
     ''' <summary>
     ''' Returns Nothing when the dialog is cancelled, so callers must check.
     ''' </summary>
-    Public Function GetParserFunction(Optional ByVal MyFunctionName As String = "") As OlapParser.ParserFunction Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.GetParserFunction
+    Public Function GetParserFunction(Optional ByVal MyFunctionName As String = "") As OlapParser.ParserFunction Implements IDesignOlapReport.GetParserFunction
         Dim ResultFunction As OlapParser.ParserFunction = Nothing
         Dim FunctionsForm As New FormFunctions(Cube, MyCube, Nothing, MyFunctionName, "", "")
         Try
@@ -80,7 +80,7 @@ Partial Public Class SegmentationWindow
         Return ResultFunction
     End Function
 
-    Public Function EditParserFunction(ByVal MyParserFunction As OlapParser.ParserFunction) As OlapParser.ParserFunction Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.EditParserFunction
+    Public Function EditParserFunction(ByVal MyParserFunction As OlapParser.ParserFunction) As OlapParser.ParserFunction Implements IDesignOlapReport.EditParserFunction
         Dim ResultFunction As OlapParser.ParserFunction = Nothing
         Dim FunctionsForm As New FormFunctions(Cube, MyParserFunction, MyCube)
         Try

@@ -171,7 +171,7 @@ Partial Public Class SolutionSource
     End Sub
 
 
-    Public ReadOnly Property Caller() As IPowerPanel Implements ILicense.Caller
+    Public ReadOnly Property Caller() As IPowerPanel
         Get
             Return mvarCaller
         End Get
@@ -188,7 +188,7 @@ Partial Public Class SolutionSource
         End Get
     End Property
 
-    Public Property FindNode() As TreeNode Implements ISuperToolTip.FindNode
+    Public Property FindNode() As TreeNode
         Get
             Return mvarFindNode
         End Get

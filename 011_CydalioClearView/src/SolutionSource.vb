@@ -72,7 +72,7 @@ Partial Public Class SolutionSource
     ''' Adjust Manager Control according to Selected Colour Schema
     ''' </summary>
     ''' <remarks></remarks>
-    Friend Sub AdjustColorSchema() Implements IColorSchema.AdjustColorSchema
+    Friend Sub AdjustColorSchema()
 
         ' Any scheme not listed here leaves the current colours unchanged. Both Black schemes
         ' use a fixed mid-grey background.

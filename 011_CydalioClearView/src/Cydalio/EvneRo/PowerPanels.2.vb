@@ -8,7 +8,7 @@ Imports Cydalio.Win.Controls
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.OLAP.Source
 
-Namespace Global.Cydalio.EvneRo
+Namespace Global.Cydalio.ClearView
     Partial Public Class PowerPanels
         Inherits C1RibbonForm
         Implements IPivotTableEvents

@@ -3,7 +3,7 @@ Imports C1.Win.C1Ribbon
 Imports Cydalio.Win.Controls
 Imports Cydalio.OlapParser
 
-Namespace Global.Cydalio.EvneRo
+Namespace Global.Cydalio.ClearView
     Partial Public Class PowerPanels
         Inherits C1.Win.C1Ribbon.C1RibbonForm
 
