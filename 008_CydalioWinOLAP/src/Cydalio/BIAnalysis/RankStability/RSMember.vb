@@ -41,7 +41,7 @@ Public Class RSMember
         mvarMember = MyMember
         mvarRSTimeMembers = New RSTimeMembers
         mvarY = Nothing
-        mvarQuadrant = RSQuadrantEnum.None
+        mvarQuadrant = RSQuadrantEnum.Unknown
         mvarCurrent = False
     End Sub
     Public Property Bounds() As System.Drawing.RectangleF Implements IRSMember.Bounds
@@ -212,7 +212,7 @@ Public Class RSMember
         ' Without a measure there is nothing to forecast. RankData has already been computed above
         ' at this point.
         If MyRSData.Measure Is Nothing Then Exit Sub
-        If MyRSData.Measure.Scope = MeasureScopeEnum.Query AndAlso MyRSData.Measure.WithMemberExpression <> "" Then
+        If MyRSData.Measure.Scope = MeasureScopeEnum.UserDefined AndAlso MyRSData.Measure.WithMemberExpression <> "" Then
             WithMdx = WithMdx & MyRSData.Measure.WithMemberExpression
             'Relate measures when defining calculated measure and its related measure
             RelatedWithExpression = MyRSData.Measure.ExtractRelatedWithExpression()
@@ -221,7 +221,7 @@ Public Class RSMember
             If Not String.IsNullOrEmpty(RelatedWithExpression) Then WithMdx = RelatedWithExpression & "|" & WithMdx
         End If
         If MyRSData.FilterData.Count > 0 Then
-            MyParser = Parser.CreateInstance(PivotAxisIndex.SlicerAxis, MyRSData.FilterData, False)
+            MyParser = Parser.CreateInstance(PivotAxisIndex.Slicer, MyRSData.FilterData, False)
             MyParser.PrepareWhereMdx(False)
             MdxWhere = MyParser.SelectMdx
             WithMdx = WithMdx & MyParser.WithMdx
