@@ -15,18 +15,18 @@ Public MustInherit Class CVMultiReport
     Inherits C1DockingTabPage
     Implements ILocalization, IColorSchema, IBaseDocument, ILicense, IImageList, IBaseDocumentHelper
 
-    Dim mvarFirstPass As Boolean = True
-    Dim mvarOwnerForm As System.Windows.Forms.Form
+    Protected mvarFirstPass As Boolean = True
+    Protected mvarOwnerForm As System.Windows.Forms.Form
     Dim mvarCVDocumentSource As CVDocumentSourceEnum
     Public Event UIMessageEvent(ByVal MySource As String, ByVal MyMessage As String, ByVal mySender As Object)
 
 
     Public Event IsDirtyChanged(ByVal Dirty As Boolean) Implements IBaseDocument.IsDirtyChanged
 
-    Dim mvarSolutionFile As SolutionFile
-    Dim mvarSolution As Solution
-    Dim mvarCurrentEvent As CVDocumentEvents
-    Private mvarLinkedParameters As LinkedParameters
+    Protected mvarSolutionFile As SolutionFile
+    Protected mvarSolution As Solution
+    Protected mvarCurrentEvent As CVDocumentEvents
+    Protected mvarLinkedParameters As LinkedParameters
 
     ''' <summary>
     ''' Subclasses must call this constructor so that the designer controls exist before any
@@ -714,5 +714,5 @@ ReplaceFilters:
         End Set
     End Property
 
-    Private mvarComments As String
+    Protected mvarComments As String
 End Class

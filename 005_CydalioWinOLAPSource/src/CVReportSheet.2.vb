@@ -146,7 +146,7 @@ Partial Public MustInherit Class CVReportSheet
             Case PanelType.Tag.GetType Is GetType(Cydalio.Connectors.Olap.Action)
                 mmAction = CType(PanelType.Tag, Cydalio.Connectors.Olap.Action)
                 ' Only URL actions get a viewer. Any other action type leaves the panel empty.
-                If mmAction.ActionType = ActionTypeEnum.Url Then
+                If mmAction.Type = ActionTypeEnum.Url Then
                     mmActionWebSource = New WebBrowserSource
                     ' The control is created without arguments, so the action is handed to it
                     ' through Tag.
@@ -204,7 +204,7 @@ Partial Public MustInherit Class CVReportSheet
                         If mmDAXTable IsNot Nothing Then
                             mmDAXTable.ImageList16 = ImageList16
                             mmDAXTable.ColorSchema = ColorSchema
-                            mmDAXTable.Language = Language
+                            mmDAXTable.Language = Languages
                             mmDAXTable.BringToFront()
                             mmDAXTable.Parent = MySmartPanel
                             mmDAXTable.Options = Options
@@ -232,7 +232,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmSegmentationControl = CType(mmSADataSource.CreateSegmentationControl(mmSAData), SegmentationControl)
                         If mmSegmentationControl IsNot Nothing Then
                             mmSegmentationControl.ColorSchema = ColorSchema
-                            mmSegmentationControl.Language = Language
+                            mmSegmentationControl.Language = Languages
                             mmSegmentationControl.BringToFront()
                             mmSegmentationControl.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(mmSegmentationControl)
@@ -306,7 +306,7 @@ Partial Public MustInherit Class CVReportSheet
                 mmSegmentation = CType(mmAdomdSegmentation.CreateSegmentationControl(), SegmentationControl)
                 If mmSegmentation IsNot Nothing Then
                     mmSegmentation.ColorSchema = ColorSchema
-                    mmSegmentation.Language = Language
+                    mmSegmentation.Language = Languages
                     mmSegmentation.BringToFront()
                     mmSegmentation.Parent = MySmartPanel
                     MySmartPanel.Controls.Add(mmSegmentation)
@@ -332,7 +332,7 @@ Partial Public MustInherit Class CVReportSheet
                     mmDAXTableAdomd.ImageList16 = ImageList16
                     mmDAXTableAdomd.ImageList32 = ImageList32
                     mmDAXTableAdomd.ColorSchema = ColorSchema
-                    mmDAXTableAdomd.Language = Language
+                    mmDAXTableAdomd.Language = Languages
                     mmDAXTableAdomd.BringToFront()
                     mmDAXTableAdomd.Parent = MySmartPanel
                     MySmartPanel.Controls.Add(mmDAXTableAdomd)
@@ -350,7 +350,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmPivotTableData = CType(mmPivotDataSource.CreatePivotTable(mmPivotData), PivotTable)
                         If mmPivotTableData IsNot Nothing Then
                             mmPivotTableData.ColorSchema = ColorSchema
-                            mmPivotTableData.Language = Language
+                            mmPivotTableData.Language = Languages
                             mmPivotTableData.BringToFront()
                             mmPivotTableData.Parent = MySmartPanel
                             mmPivotTableData.Options = Options
@@ -373,7 +373,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmPivotTableParser = CType(mmParserDataSource.CreatePivotTable(mmParserBuilder), PivotTable)
                         If mmPivotTableParser IsNot Nothing Then
                             mmPivotTableParser.ColorSchema = ColorSchema
-                            mmPivotTableParser.Language = Language
+                            mmPivotTableParser.Language = Languages
                             mmPivotTableParser.BringToFront()
                             mmPivotTableParser.Parent = MySmartPanel
                             mmPivotTableParser.Options = Options
@@ -400,7 +400,7 @@ Partial Public MustInherit Class CVReportSheet
                         OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                         If mmPanelPivotQueryOffline IsNot Nothing Then
                             mmPanelPivotQueryOffline.ColorSchema = ColorSchema
-                            mmPanelPivotQueryOffline.Language = Language
+                            mmPanelPivotQueryOffline.Language = Languages
                             mmPanelPivotQueryOffline.BringToFront()
                             mmPanelPivotQueryOffline.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(mmPanelPivotQueryOffline)
@@ -418,7 +418,7 @@ Partial Public MustInherit Class CVReportSheet
                             OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                             If mmPanelPivotQueryTable IsNot Nothing Then
                                 mmPanelPivotQueryTable.ColorSchema = ColorSchema
-                                mmPanelPivotQueryTable.Language = Language
+                                mmPanelPivotQueryTable.Language = Languages
                                 mmPanelPivotQueryTable.BringToFront()
                                 mmPanelPivotQueryTable.Parent = MySmartPanel
                                 MySmartPanel.Controls.Add(mmPanelPivotQueryTable)
@@ -447,7 +447,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmPanelDAXTable.ImageList16 = ImageList16
                         mmPanelDAXTable.ImageList32 = ImageList32
                         mmPanelDAXTable.ColorSchema = ColorSchema
-                        mmPanelDAXTable.Language = Language
+                        mmPanelDAXTable.Language = Languages
                         mmPanelDAXTable.BringToFront()
                         mmPanelDAXTable.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(mmPanelDAXTable)
@@ -489,7 +489,7 @@ Partial Public MustInherit Class CVReportSheet
                         OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                         If mmPanelSegmentation IsNot Nothing Then
                             mmPanelSegmentation.ColorSchema = ColorSchema
-                            mmPanelSegmentation.Language = Language
+                            mmPanelSegmentation.Language = Languages
                             mmPanelSegmentation.BringToFront()
                             mmPanelSegmentation.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(mmPanelSegmentation)
@@ -543,7 +543,7 @@ Partial Public MustInherit Class CVReportSheet
                     mmSegmentationQueryControl = CType(mmSegmentationQuery.CreateSegmentationControl(), SegmentationControl)
                     If mmSegmentationQueryControl IsNot Nothing Then
                         mmSegmentationQueryControl.ColorSchema = ColorSchema
-                        mmSegmentationQueryControl.Language = Language
+                        mmSegmentationQueryControl.Language = Languages
                         mmSegmentationQueryControl.BringToFront()
                         mmSegmentationQueryControl.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(mmSegmentationQueryControl)
@@ -588,7 +588,7 @@ Partial Public MustInherit Class CVReportSheet
                     mmPivotQueryTable = CType(mmPivotQuery.CreatePivotTable(), PivotTable)
                     If mmPivotQueryTable IsNot Nothing Then
                         mmPivotQueryTable.ColorSchema = ColorSchema
-                        mmPivotQueryTable.Language = Language
+                        mmPivotQueryTable.Language = Languages
                         mmPivotQueryTable.BringToFront()
                         mmPivotQueryTable.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(mmPivotQueryTable)
@@ -606,7 +606,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmDAXQueryTable.ImageList16 = ImageList16
                         mmDAXQueryTable.ImageList32 = ImageList32
                         mmDAXQueryTable.ColorSchema = ColorSchema
-                        mmDAXQueryTable.Language = Language
+                        mmDAXQueryTable.Language = Languages
                         mmDAXQueryTable.BringToFront()
                         mmDAXQueryTable.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(mmDAXQueryTable)
@@ -757,7 +757,7 @@ Partial Public MustInherit Class CVReportSheet
                         mmPivotTableOffline = CType(mmSmartTable.CreatePivotTable(mmAdomdPivotTable), PivotTable)
                         If mmPivotTableOffline IsNot Nothing Then
                             mmPivotTableOffline.ColorSchema = ColorSchema
-                            mmPivotTableOffline.Language = Language
+                            mmPivotTableOffline.Language = Languages
                             mmPivotTableOffline.Parent = MySmartPanel
                             mmPivotTableOffline.BringToFront()
                             MySmartPanel.Controls.Add(mmPivotTableOffline)

@@ -135,7 +135,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 ' Only URL actions get a viewer; an action of any other type leaves the panel
                 ' empty.
-                If OlapAction.ActionType = Cydalio.Connectors.Olap.ActionTypeEnum.Url Then
+                If OlapAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.Url Then
                     tmpWebBrowserSource = New WebBrowserSource
                     tmpWebBrowserSource.Tag = OlapAction
                     tmpWebBrowserSource.Parent = MySmartPanel

@@ -35,7 +35,7 @@ Partial Public MustInherit Class CVReportSheet
             Case objPanelType.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Action)
                 Dim objAction As Cydalio.Connectors.Olap.Action = CType(objPanelType.Tag, Cydalio.Connectors.Olap.Action)
                 ' Only URL actions open a browser view; any other action type adds nothing.
-                If objAction.ActionType = ActionTypeEnum.Url Then
+                If objAction.Type = ActionTypeEnum.Url Then
                     Dim objSource As WebBrowserSource = New WebBrowserSource()
                     ' The browser view takes its definition through Tag rather than a
                     ' constructor argument. The same pattern is used for the report viewers
@@ -89,7 +89,7 @@ Partial Public MustInherit Class CVReportSheet
                         If objSource IsNot Nothing Then
                             objSource.ImageList16 = Me.ImageList16
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             objSource.Culture = Me.Culture
@@ -107,14 +107,14 @@ Partial Public MustInherit Class CVReportSheet
                 ' Source must be exactly DataSource. A subclass of DataSource is skipped, as
                 ' are missing sources or cubes. The same rule applies to RSData and PivotData
                 ' below.
-                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
-                    Dim objDataSource As DataSource = objContent.Source
+                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(Cydalio.Solutions.DataSource) Then
+                    Dim objDataSource As Cydalio.Solutions.DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
                     If objCube IsNot Nothing Then
                         Dim objSource As SegmentationControl = New SegmentationControl(objDataSource, objContent)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(objSource)
@@ -127,8 +127,8 @@ Partial Public MustInherit Class CVReportSheet
 
             Case objPanelType.Tag.GetType() Is GetType(RSData)
                 Dim objContent As RSData = CType(objPanelType.Tag, RSData)
-                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
-                    Dim objDataSource As DataSource = objContent.Source
+                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(Cydalio.Solutions.DataSource) Then
+                    Dim objDataSource As Cydalio.Solutions.DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
                     If objCube IsNot Nothing Then
                         ' Rank trend tables built from RSData run in Report usage mode.
@@ -188,7 +188,7 @@ Partial Public MustInherit Class CVReportSheet
                 Dim objSource As SegmentationControl = CType(objContent.ToSegmentationControl(), SegmentationControl)
                 If objSource IsNot Nothing Then
                     objSource.ColorSchema = Me.ColorSchema
-                    objSource.Language = Me.Language
+                    objSource.Language = Me.Languages
                     objSource.BringToFront()
                     objSource.Parent = MySmartPanel
                     MySmartPanel.Controls.Add(objSource)
@@ -212,7 +212,7 @@ Partial Public MustInherit Class CVReportSheet
                     objSource.ImageList16 = Me.ImageList16
                     objSource.ImageList32 = Me.ImageList32
                     objSource.ColorSchema = Me.ColorSchema
-                    objSource.Language = Me.Language
+                    objSource.Language = Me.Languages
                     objSource.BringToFront()
                     objSource.Parent = MySmartPanel
                     MySmartPanel.Controls.Add(objSource)
@@ -220,14 +220,14 @@ Partial Public MustInherit Class CVReportSheet
 
             Case objPanelType.Tag.GetType() Is GetType(PivotData)
                 Dim objContent As PivotData = CType(objPanelType.Tag, PivotData)
-                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
-                    Dim objDataSource As DataSource = objContent.Source
+                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(Cydalio.Solutions.DataSource) Then
+                    Dim objDataSource As Cydalio.Solutions.DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
                     If objCube IsNot Nothing Then
                         Dim objSource As PivotTable = New PivotTable(objDataSource, objContent)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             objSource.Culture = Me.Culture
@@ -243,14 +243,14 @@ Partial Public MustInherit Class CVReportSheet
                 Dim objContent As Cydalio.OlapParser.ParserBuilder = CType(objPanelType.Tag, Cydalio.OlapParser.ParserBuilder)
                 ' A parser builder is accepted on the same terms as PivotData: an exact
                 ' DataSource with a cube.
-                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(DataSource) Then
-                    Dim objDataSource As DataSource = objContent.Source
+                If objContent IsNot Nothing AndAlso objContent.Source IsNot Nothing AndAlso objContent.Source.GetType() Is GetType(Cydalio.Solutions.DataSource) Then
+                    Dim objDataSource As Cydalio.Solutions.DataSource = objContent.Source
                     Dim objCube As Cube = objDataSource.Cube
                     If objCube IsNot Nothing Then
                         Dim objSource As PivotTable = New PivotTable(objDataSource, objContent)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             objSource.Culture = Me.Culture
@@ -262,8 +262,8 @@ Partial Public MustInherit Class CVReportSheet
                     End If
                 End If
 
-            Case objPanelType.Tag.GetType() Is GetType(DataSource)
-                Dim objDataSource As DataSource = CType(objPanelType.Tag, DataSource)
+            Case objPanelType.Tag.GetType() Is GetType(Cydalio.Solutions.DataSource)
+                Dim objDataSource As Cydalio.Solutions.DataSource = CType(objPanelType.Tag, Cydalio.Solutions.DataSource)
                 If Not String.IsNullOrEmpty(objDataSource.Provider) Then
                     ' Provider is compared upper-cased, so "msolap" and "MsOlap" both match.
                     ' Only MSOLAP builds a view. MSSQL, ODBC, OLEDB, ORACLE and any unlisted
@@ -332,7 +332,7 @@ Partial Public MustInherit Class CVReportSheet
                         OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(objSource)
@@ -350,7 +350,7 @@ Partial Public MustInherit Class CVReportSheet
                             OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                             If objSource IsNot Nothing Then
                                 objSource.ColorSchema = Me.ColorSchema
-                                objSource.Language = Me.Language
+                                objSource.Language = Me.Languages
                                 objSource.BringToFront()
                                 objSource.Parent = MySmartPanel
                                 MySmartPanel.Controls.Add(objSource)
@@ -375,7 +375,7 @@ Partial Public MustInherit Class CVReportSheet
                         objSource.ImageList16 = Me.ImageList16
                         objSource.ImageList32 = Me.ImageList32
                         objSource.ColorSchema = Me.ColorSchema
-                        objSource.Language = Me.Language
+                        objSource.Language = Me.Languages
                         objSource.BringToFront()
                         objSource.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(objSource)
@@ -414,7 +414,7 @@ Partial Public MustInherit Class CVReportSheet
                         OnDocumentEvent(CVDocumentEvents.Initialized, Nothing)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.BringToFront()
                             objSource.Parent = MySmartPanel
                             MySmartPanel.Controls.Add(objSource)
@@ -462,7 +462,7 @@ Partial Public MustInherit Class CVReportSheet
                     Dim objSource As SegmentationControl = New SegmentationControl(objQuery)
                     If objSource IsNot Nothing Then
                         objSource.ColorSchema = Me.ColorSchema
-                        objSource.Language = Me.Language
+                        objSource.Language = Me.Languages
                         objSource.BringToFront()
                         objSource.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(objSource)
@@ -505,7 +505,7 @@ Partial Public MustInherit Class CVReportSheet
                     Dim objSource As PivotTable = New PivotTable(objQuery)
                     If objSource IsNot Nothing Then
                         objSource.ColorSchema = Me.ColorSchema
-                        objSource.Language = Me.Language
+                        objSource.Language = Me.Languages
                         objSource.BringToFront()
                         objSource.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(objSource)
@@ -521,7 +521,7 @@ Partial Public MustInherit Class CVReportSheet
                         objSource.ImageList16 = Me.ImageList16
                         objSource.ImageList32 = Me.ImageList32
                         objSource.ColorSchema = Me.ColorSchema
-                        objSource.Language = Me.Language
+                        objSource.Language = Me.Languages
                         objSource.BringToFront()
                         objSource.Parent = MySmartPanel
                         MySmartPanel.Controls.Add(objSource)
@@ -664,7 +664,7 @@ Partial Public MustInherit Class CVReportSheet
                         Dim objSource As PivotTable = New PivotTable(objSmartTable, objContent)
                         If objSource IsNot Nothing Then
                             objSource.ColorSchema = Me.ColorSchema
-                            objSource.Language = Me.Language
+                            objSource.Language = Me.Languages
                             objSource.Parent = MySmartPanel
                             objSource.BringToFront()
                             MySmartPanel.Controls.Add(objSource)

@@ -48,6 +48,21 @@ Public Class ReportViewerSource
 
     End Function
 
+    ''' <summary>
+    ''' A copy of this viewer for another panel, made as CreateInstance makes it (Nothing when
+    ''' there is nothing to copy).
+    ''' </summary>
+    Public Function Clone() As Object
+        Return CreateInstance(Me)
+    End Function
+
+    ''' <summary>
+    ''' Places the viewer in the panel that shows it.
+    ''' </summary>
+    Public Sub SetOwnerPanel(ByVal MyPanel As SmartPanel)
+        Me.Parent = MyPanel
+    End Sub
+
 
     ''' <summary>
     ''' This always builds exactly one sheet with one group holding a single panel bound to this
