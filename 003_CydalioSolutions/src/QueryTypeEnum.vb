@@ -17,4 +17,11 @@ Public Enum QueryTypeEnum
     RankQuadrantQuery
     DrillThroughQuery
     PowerPanelsGrid
+    DrillThrough = DrillThroughQuery
+    SQL = MSSQLQuery
+    Panel = PowerPanelsGrid
+    Pivot = MDXQuery
+    PivotGraph3D = MDXGraph
+    Segmentation = SegmentationQuery
+    RankStabilityQuery = RankQuadrantQuery
 End Enum

@@ -9,4 +9,10 @@ Public Enum QueryUsageMode
     RankStatistics
     Segmentation
     DAX
+    Standard = Pivot
+    Normal = Pivot
+    PivotTable = Pivot
+    OLAP = Pivot
+    SnapshotAnalysis = SnapShot
+    DAXTable = DAX
 End Enum

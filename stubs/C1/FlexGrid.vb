@@ -907,11 +907,14 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public ReadOnly Property HeightDisplay As Integer
+        Public Property HeightDisplay As Integer
             Get
                 If Not Visible OrElse mTreeHidden Then Return 0
                 Return If(mSize >= 0, mSize, If(mGrid Is Nothing, 20, mGrid.Rows.DefaultSize))
             End Get
+            Set(value As Integer)
+                Height = value
+            End Set
         End Property
 
         Public Property IsNode As Boolean
@@ -1642,6 +1645,15 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Adds a row whose cells take the tab-separated items of the text.</summary>
         Public Function AddItem(item As String) As Row
             Dim r = Rows.Add()
+            Dim parts = If(item, "").Split(CChar(vbTab))
+            For c = 0 To Math.Min(parts.Length, Cols.Count) - 1
+                r.Cells(c) = parts(c)
+            Next
+            Return r
+        End Function
+
+        Public Function AddItem(item As String, index As Integer) As Row
+            Dim r = Rows.Insert(index)
             Dim parts = If(item, "").Split(CChar(vbTab))
             For c = 0 To Math.Min(parts.Length, Cols.Count) - 1
                 r.Cells(c) = parts(c)

@@ -18,6 +18,9 @@ Namespace Constants
         ClearView_Premium_Trial = 9
         ClearView_Starter = 10
         License = 11
+        None = 0
+        Free_Edition = None
+        Evaluation = Trial
     End Enum
 
 End Namespace

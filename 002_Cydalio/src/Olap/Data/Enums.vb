@@ -359,6 +359,7 @@ Public Enum SnapshotDisplayMode
     DifferencePercentage
     Ratio
     Markup
+    None = -1
 End Enum
 
 

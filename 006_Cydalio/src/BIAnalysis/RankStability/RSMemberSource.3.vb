@@ -89,11 +89,11 @@ Partial Public Class RSMemberSource
                     ' ValueCount starts at 0 and goes up once per member, so it always equals i
                     ' here.
                     StickY(ValueCount) = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(i).ActualValue
-                    MinStickMeasure = Math.Min(MinStickMeasure, StickY(ValueCount))
-                    MaxStickMeasure = Math.Max(MaxStickMeasure, StickY(ValueCount))
+                    MinStickMeasure = System.Math.Min(MinStickMeasure, StickY(ValueCount))
+                    MaxStickMeasure = System.Math.Max(MaxStickMeasure, StickY(ValueCount))
                     LineY(ValueCount) = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(i).TrendValue
-                    MinMeasure = Math.Min(MinStickMeasure, LineY(ValueCount))
-                    MaxMeasure = Math.Max(MaxStickMeasure, LineY(ValueCount))
+                    MinMeasure = System.Math.Min(MinStickMeasure, LineY(ValueCount))
+                    MaxMeasure = System.Math.Max(MaxStickMeasure, LineY(ValueCount))
                     ValueCount = ValueCount + 1
                     ' Names are collected in the same order as the values so label i matches bar
                     ' i.

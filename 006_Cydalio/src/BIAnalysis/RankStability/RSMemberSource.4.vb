@@ -98,14 +98,14 @@ Namespace BIAnalysis.RankStability
                     ' as MyTimeList.
                     For i = 0 To MyMSMember.MyTimeList.Count - 1
                         RankY(j) = MyMSMember.MyTimeList(i).RelativeRank
-                        MinRank = Math.Min(MinRank, RankY(j))
-                        MaxRank = Math.Max(MaxRank, RankY(j))
+                        MinRank = System.Math.Min(MinRank, RankY(j))
+                        MaxRank = System.Math.Max(MaxRank, RankY(j))
                         ' CInt rounds a fractional trend to the nearest whole number, with halves
                         ' going to the even one (2.5 gives 2). The chart can therefore differ from
                         ' the grid, which formats the raw RankTrend.
                         TrendY(j) = CInt(MyMSMember.MyTimeList(i).RankTrend)
-                        MinTrend = Math.Min(MinTrend, TrendY(j))
-                        MaxTrend = Math.Max(MaxTrend, TrendY(j))
+                        MinTrend = System.Math.Min(MinTrend, TrendY(j))
+                        MaxTrend = System.Math.Max(MaxTrend, TrendY(j))
                         j += 1
                         MyPeriod.Add(MyMSMember.MyTimeList(i).TimeValue)
                     Next

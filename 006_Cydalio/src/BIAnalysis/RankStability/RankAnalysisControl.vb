@@ -274,8 +274,8 @@ Public Class RankAnalysisControl
                 RelativeRank(i) = RankCount - Me.MSMembers(i).RelativeRank - AvgRank
             Next
             For i = 0 To MemberCount - 1
-                MinStability = Math.Min(MinStability, Me.MSMembers(i).StabilityRank)
-                MaxStability = Math.Max(MaxStability, Me.MSMembers(i).StabilityRank)
+                MinStability = System.Math.Min(MinStability, Me.MSMembers(i).StabilityRank)
+                MaxStability = System.Math.Max(MaxStability, Me.MSMembers(i).StabilityRank)
             Next
             ' This is half the spread of StabilityRank, not its midpoint. With values 2 to 10 it
             ' is 4, so 10 becomes 6 and 2 becomes -2 before scaling by MaxStability.

@@ -101,8 +101,8 @@ Namespace BIAnalysis.RankStability
                 Next
 
                 For x = 0 To ndSize - 1
-                    nMinY = Math.Min(nMinY, PointList(x).Y)
-                    nMaxY = Math.Max(nMaxY, PointList(x).Y)
+                    nMinY = System.Math.Min(nMinY, PointList(x).Y)
+                    nMaxY = System.Math.Max(nMaxY, PointList(x).Y)
                 Next
 
                 ' Half the Y range is subtracted, not the midpoint. Example: Y from 2 to 10 gives
@@ -300,8 +300,8 @@ Namespace BIAnalysis.RankStability
                 Next
 
                 For x = 0 To ndSize - 1
-                    nMinY = Math.Min(nMinY, PointList(x).Y)
-                    nMaxY = Math.Max(nMaxY, PointList(x).Y)
+                    nMinY = System.Math.Min(nMinY, PointList(x).Y)
+                    nMaxY = System.Math.Max(nMaxY, PointList(x).Y)
                 Next
 
                 nHlfLft = (nMaxY - nMinY) / 2

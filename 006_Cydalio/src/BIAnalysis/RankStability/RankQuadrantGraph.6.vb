@@ -35,7 +35,7 @@ Partial Public Class RankQuadrantGraph
     End Sub
 
 
-    Public Function BuildString() As String Implements Cydalio.Solutions.IQuery.BuildString
+    Public Function BuildString() As String
         Dim sVal As String
 
         Dim mySB As StringBuilder
@@ -77,7 +77,7 @@ Partial Public Class RankQuadrantGraph
     ''' Expects only the Name:ARGB; list held in QuadrantColors. Entries with unknown names are
     ''' ignored, and colours not listed keep their current values.
     ''' </summary>
-    Public Sub ParseString(ByVal MyString As String) Implements Cydalio.Solutions.IQuery.ParseString
+    Public Sub ParseString(ByVal MyString As String)
 
         ' Any failure, such as a non-numeric value, is swallowed. Colours parsed before the
         ' failing entry keep their new values and the rest stay unchanged.

@@ -66,7 +66,7 @@ Partial Public MustInherit Class SegmentationControl
     ''' The base implementation does nothing.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Overridable Sub ExtractFilterInfo() Implements Solutions.IQuery.ExtractFilterInfo
+    Public Overridable Sub ExtractFilterInfo()
 
     End Sub
 

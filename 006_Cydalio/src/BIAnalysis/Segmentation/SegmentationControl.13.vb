@@ -266,7 +266,7 @@ Namespace BIAnalysis.Segmentation
             End Set
         End Property
 
-        Public Property IsBusy As Boolean Implements IQuery.IsBusy
+        Public Property IsBusy As Boolean
             Get
                 Return mvarIsBusy
             End Get

@@ -187,7 +187,7 @@ Namespace BIAnalysis.Segmentation
 
 #Region "Pivot Graph control"
 
-    Public ReadOnly Property PivotGraphQueries() As PivotGraphQueries Implements IQuery.PivotGraphQueries
+    Public ReadOnly Property PivotGraphQueries() As PivotGraphQueries
       Get
 
         If mvarPivotGraphQueries Is Nothing Then
@@ -198,7 +198,7 @@ Namespace BIAnalysis.Segmentation
       End Get
     End Property
 
-    Public ReadOnly Property PivotGraphs() As PivotGraphs Implements IQuery.PivotGraphs
+    Public ReadOnly Property PivotGraphs() As PivotGraphs
       Get
         If mvarPivotGraphs Is Nothing Then
           mvarPivotGraphs = New PivotGraphs

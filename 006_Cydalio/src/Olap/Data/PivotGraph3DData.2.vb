@@ -150,9 +150,9 @@ Namespace Olap.Data
             For i = 0 To 1
               For j = 0 To 1
                 If i Mod 2 = 0 Then
-                  MaData(j, i) = i * 5 * ocs.Next() + Math.Abs(2 * i * i * j)
+                  MaData(j, i) = i * 5 * ocs.Next() + System.Math.Abs(2 * i * i * j)
                 Else
-                  MaData(j, i) = i * -5 * CDbl(ocs.Next()) + Math.Abs(2 * i * j)
+                  MaData(j, i) = i * -5 * CDbl(ocs.Next()) + System.Math.Abs(2 * i * j)
                 End If
               Next j
             Next i

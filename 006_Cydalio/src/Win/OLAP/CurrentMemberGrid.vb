@@ -13,6 +13,10 @@ Namespace Win.OLAP
         Private mvarPivotStyles As Cydalio.Olap.Data.PivotStyles
         Private mvarColorSchema As ColorSchemaEnum
         Private mvarPivotParameters As Solutions.PivotParameters
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal MyOwner As Object, ByVal MyType As Solutions.CurrentMemberGridType)
             ' This runs the parameterless constructor first, so whatever it sets up is in place
             ' before the settings below.

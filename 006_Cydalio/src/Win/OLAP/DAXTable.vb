@@ -55,7 +55,7 @@ Public MustInherit Class DAXTable
     Public MustOverride Sub ResetLanguage() Implements ILocalization.ResetLanguage
 
     Public MustOverride Sub ExecuteQuery() Implements IQuery.ExecuteQuery
-    Public MustOverride Sub ExecuteQuery(ByVal MyMdxCommand As String) Implements IQuery.ExecuteQuery
+    Public MustOverride Sub ExecuteQuery(ByVal MyMdxCommand As String)
 
     ''' <summary>
     ''' Uses the same setup as the DAXQuery constructor but without loading saved styles, so

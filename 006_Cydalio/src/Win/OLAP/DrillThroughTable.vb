@@ -409,7 +409,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public Property Action() As Cydalio.Connectors.Olap.Action Implements Cydalio.Solutions.IQuery.Action
+        Public Property Action() As Cydalio.Connectors.Olap.Action
             Get
                 Return mvarAction
             End Get
@@ -473,7 +473,7 @@ Namespace Win.OLAP
             End Get
         End Property
         Public Property QueryUsageMode() As Cydalio.Solutions.QueryUsageMode Implements Cydalio.Solutions.IQuery.QueryUsageMode
-        Public ReadOnly Property PanelID() As String Implements Cydalio.Solutions.IQuery.PanelID
+        Public ReadOnly Property PanelID() As String
             Get
                 Dim blnResult As Boolean
                 If Me.Parent Is Nothing Then GoTo exiting
@@ -494,7 +494,7 @@ exiting:
 #End Region
 
         'Para esta tabla, el panelID representa el panel al cual se refiere.
-        Public ReadOnly Property SourcePanelID() As String Implements Cydalio.Solutions.IQuery.SourcePanelID
+        Public ReadOnly Property SourcePanelID() As String
             Get
                 ' Unlike PivotTable, this accepts only an owner whose immediate base type is
                 ' PivotTable. An owner that is exactly a PivotTable, or of any other type, yields

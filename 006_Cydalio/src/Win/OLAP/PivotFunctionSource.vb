@@ -267,7 +267,7 @@ Public Class PivotFunctionSource
             ' Don't show tooltips if the mouse hasn't moved much 
             ' (avoids spurious tooltips during a click for eg)
             tempPoint = New Point(e.X, e.Y)
-            If Math.Abs(tempPoint.X - toolTipCurrentPoint.X) < 4 AndAlso Math.Abs(tempPoint.X - toolTipCurrentPoint.X) < 4 Then Exit Sub
+            If System.Math.Abs(tempPoint.X - toolTipCurrentPoint.X) < 4 AndAlso System.Math.Abs(tempPoint.X - toolTipCurrentPoint.X) < 4 Then Exit Sub
 
             tempNode = oPivotFunctionSource.GetNodeAt(tempPoint.X, tempPoint.Y)
             ' Staying on the same node does not re-show the tooltip; it shows once each time a new

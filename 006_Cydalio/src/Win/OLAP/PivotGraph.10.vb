@@ -115,7 +115,7 @@ Partial Public MustInherit Class PivotGraph
         End Set
     End Property
 
-    Public ReadOnly Property PanelID() As String Implements Cydalio.Solutions.IQuery.PanelID
+    Public ReadOnly Property PanelID() As String
         Get
             Dim mvarText As String
 
@@ -133,7 +133,7 @@ Partial Public MustInherit Class PivotGraph
         End Get
     End Property
 
-    Public ReadOnly Property SourcePanelID() As String Implements Cydalio.Solutions.IQuery.SourcePanelID
+    Public ReadOnly Property SourcePanelID() As String
         Get
             Dim mvarBoolean1, mvarBoolean2 As Boolean
 

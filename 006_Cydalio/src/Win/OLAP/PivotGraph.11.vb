@@ -157,7 +157,7 @@ Partial Public MustInherit Class PivotGraph
 #End Region
 
 #Region " IPivotGraph2D Implementation "
-    Public Property CanFireEvents() As Boolean
+    Public Property CanFireEvents() As Boolean Implements Cydalio.Solutions.IQuery.CanFireEvents
         Get
             Return mvarCanFireEvents
         End Get

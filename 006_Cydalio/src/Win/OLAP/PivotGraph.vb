@@ -64,7 +64,7 @@ Partial Public MustInherit Class PivotGraph
     '----------------------------------------------------------------
     'METHOD NAME:BuildString() 
     '----------------------------------------------------------------
-    Public MustOverride Function BuildString() As String Implements Cydalio.Solutions.IQuery.BuildString
+    Public MustOverride Function BuildString() As String
 
 
     '----------------------------------------------------------------
@@ -75,7 +75,7 @@ Partial Public MustInherit Class PivotGraph
     '----------------------------------------------------------------
     'METHOD NAME: PrepareDataLabels()
     '----------------------------------------------------------------
-    Public MustOverride Sub PrepareDataLabels(ByVal MyShow As Boolean) Implements Cydalio.Solutions.IQuery.PrepareDataLabels
+    Public MustOverride Sub PrepareDataLabels(ByVal MyShow As Boolean)
 
 
 End Class

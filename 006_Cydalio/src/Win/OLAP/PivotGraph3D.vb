@@ -71,9 +71,9 @@ Namespace Win.OLAP
 
         Public MustOverride Function BuildString() As String
 
-        Public MustOverride Sub ExecuteQuery()
+        Public MustOverride Sub ExecuteQuery() Implements Cydalio.Solutions.IQuery.ExecuteQuery
 
-        Public MustOverride Sub RefreshQuery()
+        Public MustOverride Sub RefreshQuery() Implements Cydalio.Solutions.IQuery.RefreshQuery
 
 #End Region
         

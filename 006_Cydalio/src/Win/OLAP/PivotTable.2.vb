@@ -66,7 +66,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public Property CanFireEvents As Boolean
+        Public Property CanFireEvents As Boolean Implements CS.IQuery.CanFireEvents
 
 
         Public ReadOnly Property QueryDataSource() As CS.DataSource Implements CS.IQuery.QueryDataSource
@@ -74,12 +74,12 @@ Namespace Win.OLAP
                 Return mvarDataSource
             End Get
         End Property
-        Public ReadOnly Property QueryType As CS.QueryTypeEnum Implements CS.IQueryPivot.QueryType
+        Public ReadOnly Property QueryType As CS.QueryTypeEnum Implements CS.IQueryPivot.QueryType, CS.IQuery.QueryType
             Get
                 Return CS.QueryTypeEnum.Pivot
             End Get
         End Property
-        Public Property QueryUsageMode() As QueryUsageMode Implements CS.IQueryPivot.QueryUsageMode
+        Public Property QueryUsageMode() As QueryUsageMode Implements CS.IQueryPivot.QueryUsageMode, CS.IQuery.QueryUsageMode
             Get
                 Return mvarUsageMode
             End Get
@@ -98,7 +98,7 @@ Namespace Win.OLAP
         ''' In the designer this returns empty before touching PivotParameters, so no parameter set
         ''' is created at design time.
         ''' </summary>
-        Public ReadOnly Property CommandText() As String Implements CS.IQueryPivot.CommandText
+        Public ReadOnly Property CommandText() As String Implements CS.IQueryPivot.CommandText, CS.IQuery.CommandText
             Get
                 If DesignMode Then
                     Return String.Empty
@@ -113,7 +113,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Created on first read, so this getter never returns Nothing.
         ''' </summary>
-        Public ReadOnly Property PivotParameters As CS.PivotParameters Implements CS.IQueryPivot.PivotParameters
+        Public ReadOnly Property PivotParameters As CS.PivotParameters Implements CS.IQueryPivot.PivotParameters, CS.IQuery.PivotParameters
             Get
                 If mvarPivotParameters Is Nothing Then
                     mvarPivotParameters = New CS.PivotParameters
@@ -126,7 +126,7 @@ Namespace Win.OLAP
         ''' Only parameters whose ChangeEditor is New open the dialog. Every other editor returns
         ''' False and leaves the parameter untouched.
         ''' </summary>
-        Public Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean Implements CS.IQueryPivot.ChangeValue
+        Public Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean Implements CS.IQueryPivot.ChangeValue, CS.IQuery.ChangeValue
 
             If MyPivotParameter Is Nothing Then
                 Return False
@@ -170,7 +170,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Does nothing here; overriding classes supply the work.
         ''' </summary>
-        Public Overridable Sub ExecuteParameters() Implements CS.IQueryPivot.ExecuteParameters
+        Public Overridable Sub ExecuteParameters() Implements CS.IQueryPivot.ExecuteParameters, CS.IQuery.ExecuteParameters
 
         End Sub
 
@@ -316,7 +316,7 @@ Namespace Win.OLAP
         ''' The setter stores any value, but a negative one reads back as 0 and the getter writes
         ''' that 0 back. For example, after StartRow = -3 a read gives 0.
         ''' </summary>
-        Public Property StartRow As Integer
+        Public Property StartRow As Integer Implements CS.IQueryPivot.StartRow
             Get
                 If mvarStartRow < 0 Then
                     mvarStartRow = 0
@@ -331,7 +331,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Same clamping as StartRow: a stored -1 reads back as 0.
         ''' </summary>
-        Public Property StartColumn As Integer
+        Public Property StartColumn As Integer Implements CS.IQueryPivot.StartColumn
             Get
                 If mvarStartColumn < 0 Then
                     mvarStartColumn = 0

@@ -71,7 +71,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property PivotData As Cydalio.Olap.Data.PivotData
+        Public ReadOnly Property PivotData As Cydalio.Olap.Data.PivotData Implements Cydalio.Solutions.IQueryPivot.PivotData
             Get
                 Return Me.mvarPivotData
             End Get
@@ -166,7 +166,7 @@ Namespace Win.OLAP
 #End Region
 
 #Region "Layouts"
-        Public Property ShowEmptyValuesInRows As Boolean
+        Public Property ShowEmptyValuesInRows As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowEmptyValuesInRows
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowEmptyValuesInRows")
 
@@ -206,7 +206,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public Property ShowIndentInRows As Boolean
+        Public Property ShowIndentInRows As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowIndentInRows
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowIndentInRows")
 
@@ -232,7 +232,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public Property ShowEmptyValuesInColumns As Boolean
+        Public Property ShowEmptyValuesInColumns As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowEmptyValuesInColumns
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowEmptyValuesInColumns")
 
@@ -265,7 +265,7 @@ Namespace Win.OLAP
         End Property
 
 
-        Public Property ShowEmptyValuesInRowsColumns As Boolean
+        Public Property ShowEmptyValuesInRowsColumns As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowEmptyValuesInRowsColumns
             Get
                 Dim MyProperty As Cydalio.Olap.Data.PivotProperty = Me.PivotProperties.Item("ShowEmptyValuesInRowsColumns")
 

@@ -68,7 +68,7 @@ Namespace Win.OLAP
             ' Math.Round(Double) uses banker's rounding, so a midpoint goes to the even neighbour:
             ' 2.5 gives 2, 3.5 gives 4 and -2.5 gives -2. Use the MidpointRounding overload if
             ' halves must always round away from zero.
-            Return Math.Round(value)
+            Return System.Math.Round(value)
         End Function
 
         Friend Shared Function GetBlueRootBackColor1() As Color

@@ -41,7 +41,7 @@ Partial Public MustInherit Class PivotTable
     ''' The getter reads the setting saved with the pivot. The setter also changes the parser's row
     ''' axis and re-runs the current query.
     ''' </summary>
-    Public Property ShowDistinctMembersInRows() As Boolean
+    Public Property ShowDistinctMembersInRows() As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowDistinctMembersInRows
 
         Get
             Dim Prop As PivotProperty
@@ -107,7 +107,7 @@ Partial Public MustInherit Class PivotTable
 #Region "          Show Distinct Members in Columns"
 #Region "                  Properties"
 
-    Public Property ShowDistinctMembersInColumns() As Boolean
+    Public Property ShowDistinctMembersInColumns() As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowDistinctMembersInColumns
 
         Get
             Dim Prop As PivotProperty
@@ -167,7 +167,7 @@ Partial Public MustInherit Class PivotTable
 #Region "          Show Distinct Member in RowsColumns"
 #Region "                   Properties"
 
-    Public Property ShowDistinctMembersInRowsColumns() As Boolean
+    Public Property ShowDistinctMembersInRowsColumns() As Boolean Implements Cydalio.Solutions.IQueryPivot.ShowDistinctMembersInRowsColumns
 
         Get
             Dim Prop As PivotProperty
@@ -203,7 +203,7 @@ Partial Public MustInherit Class PivotTable
     ''' The setting is saved with the pivot. Changing it rebuilds the row axis and re-runs the
     ''' query.
     ''' </summary>
-    Public Property UseGenerateInRows() As Boolean
+    Public Property UseGenerateInRows() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseGenerateInRows
 
         Get
             Dim Prop As PivotProperty
@@ -259,7 +259,7 @@ Partial Public MustInherit Class PivotTable
     End Property
 
 
-    Public Property UseGenerateInColumns() As Boolean
+    Public Property UseGenerateInColumns() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseGenerateInColumns
 
         Get
 
@@ -321,7 +321,7 @@ Partial Public MustInherit Class PivotTable
     ''' The setting is saved with the pivot. Changing it rebuilds the row axis and re-runs the
     ''' query.
     ''' </summary>
-    Public Property UseCrossProductInRows() As Boolean
+    Public Property UseCrossProductInRows() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseCrossProductInRows
 
         Get
             Dim Prop As PivotProperty
@@ -377,7 +377,7 @@ Partial Public MustInherit Class PivotTable
 
     End Property
 
-    Public Property UseCrossProductInColumns() As Boolean
+    Public Property UseCrossProductInColumns() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseCrossProductInColumns
 
         Get
             Dim Prop As PivotProperty

@@ -47,7 +47,7 @@ Partial Public MustInherit Class PivotTable
 
 #Region "  Settings "
 
-    Public Property UseGenerateInRowsColumns() As Boolean
+    Public Property UseGenerateInRowsColumns() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseGenerateInRowsColumns
         Get
             Dim mvarProperty As PivotProperty
             Dim mvarHasValue As Boolean
@@ -92,7 +92,7 @@ Partial Public MustInherit Class PivotTable
         End Set
     End Property
 
-    Public Property UseServerFormatting() As Boolean
+    Public Property UseServerFormatting() As Boolean Implements Cydalio.Solutions.IQueryPivot.UseServerFormatting
         Get
             Dim mvarReturnValue As Boolean
             Dim mvarProperty As PivotProperty
@@ -183,7 +183,7 @@ Partial Public MustInherit Class PivotTable
         End Get
     End Property
 
-    Public ReadOnly Property CalculatedRowCols() As CalculatedRowCols Implements IQuery.CalculatedRowCols
+    Public ReadOnly Property CalculatedRowCols() As CalculatedRowCols
         Get
             ' Created on first read and reused afterwards, so callers never get Nothing.
             If mvarCalculatedRowCols Is Nothing Then mvarCalculatedRowCols = New CalculatedRowCols()
@@ -192,7 +192,7 @@ Partial Public MustInherit Class PivotTable
         End Get
     End Property
 
-    Public ReadOnly Property FixedRowPivotRanges() As PivotRanges Implements IQuery.FixedRowPivotRanges
+    Public ReadOnly Property FixedRowPivotRanges() As PivotRanges
         Get
             ' Created on first read and reused afterwards, so callers never get Nothing.
             If mvarFixedRowPivotRanges Is Nothing Then mvarFixedRowPivotRanges = New PivotRanges
@@ -201,7 +201,7 @@ Partial Public MustInherit Class PivotTable
         End Get
     End Property
 
-    Public ReadOnly Property FixedColPivotRanges() As PivotRanges Implements IQuery.FixedColPivotRanges
+    Public ReadOnly Property FixedColPivotRanges() As PivotRanges
         Get
             If mvarFixedColPivotRanges Is Nothing Then mvarFixedColPivotRanges = New PivotRanges
             Return mvarFixedColPivotRanges
@@ -211,7 +211,7 @@ Partial Public MustInherit Class PivotTable
 #End Region
 
 
-    Public ReadOnly Property RowCount() As Integer Implements IQuery.RowCount
+    Public ReadOnly Property RowCount() As Integer
         Get
             Dim mvarReturnValue As Integer
             Dim bol1, bol2 As Boolean
@@ -247,7 +247,7 @@ Partial Public MustInherit Class PivotTable
         End Get
     End Property
 
-    Public ReadOnly Property ColumnCount() As Integer Implements IQuery.ColumnCount
+    Public ReadOnly Property ColumnCount() As Integer
         Get
             Dim mvarReturnValue As Integer
             Dim bol1, bol2 As Boolean

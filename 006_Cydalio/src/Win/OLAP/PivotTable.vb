@@ -294,19 +294,19 @@ Namespace Win.OLAP
 
         Public MustOverride Sub PrepareDescriptiveStatistics(ByRef MyPivotMeasure As PivotMeasure)
 
-        Public MustOverride Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
+        Public MustOverride Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True) Implements Solutions.IQuery.SaveQuery
 
-        Public MustOverride Sub ExecuteQuery()
+        Public MustOverride Sub ExecuteQuery() Implements Solutions.IQuery.ExecuteQuery
 
-        Public MustOverride Sub RefreshQuery()
+        Public MustOverride Sub RefreshQuery() Implements Solutions.IQuery.RefreshQuery
 
-        Public MustOverride Sub CancelQuery()
+        Public MustOverride Sub CancelQuery() Implements Solutions.IQuery.CancelQuery
 
-        Public MustOverride ReadOnly Property IsExecuting() As Boolean
+        Public MustOverride ReadOnly Property IsExecuting() As Boolean Implements Solutions.IQuery.IsExecuting
 
         Public MustOverride Sub ExecuteQuery(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder)
 
-        Public MustOverride Sub ChangeDataSource(ByVal MyDataSource As Solutions.DataSource)
+        Public MustOverride Sub ChangeDataSource(ByVal MyDataSource As Solutions.DataSource) Implements Solutions.IQuery.ChangeDataSource
 
         Public MustOverride Function GetSmartTableFromCellset(Optional ByVal MyIncludeMeta As Boolean = True) As SmartTable
 

@@ -176,6 +176,8 @@ Public Enum SparklineType
     Points
     TrendLine
     TrendColumn
+    Bar = Column
+    TrendBar = TrendColumn
 End Enum
 
 ''' <summary>

@@ -109,7 +109,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Subclasses supply the actual query execution, cancellation and data-source switching.
         ''' </summary>
-        Public MustOverride Sub ExecuteInternally() Implements IQuery.ExecuteInternally
+        Public MustOverride Sub ExecuteInternally()
 
         Public MustOverride ReadOnly Property OlapInfo() As String Implements IOlapInfo.OlapInfo
 
@@ -152,7 +152,7 @@ Namespace Win.OLAP
 
 #End Region
 
-        Public ReadOnly Property PivotParameters() As PivotParameters Implements IPivotParameter.PivotParameters
+        Public ReadOnly Property PivotParameters() As PivotParameters Implements IQuery.PivotParameters
             Get
                 ' Created on first access, so callers never get Nothing here.
                 If mvarPivotParameters Is Nothing Then
@@ -162,11 +162,11 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean Implements IPivotParameter.ChangeValue
+        Public Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean Implements IQuery.ChangeValue
 
         End Function
 
-        Public Overridable Sub ExecuteParameters() Implements IPivotParameter.ExecuteParameters
+        Public Overridable Sub ExecuteParameters() Implements IQuery.ExecuteParameters
 
         End Sub
 

@@ -104,6 +104,11 @@ Namespace Win.OLAP
 
         End Sub
 
+        Public Sub New(ByVal MyDataSource As Cydalio.Solutions.DataSource, ByVal MySQL As String, ByVal MyDatabaseName As String)
+            Me.New()
+            ReCreate(MyDataSource, MySQL, MyDatabaseName)
+        End Sub
+
         Public Sub ReCreate(ByVal MyDataSource As Cydalio.Solutions.DataSource, ByVal MySQL As String, ByVal MyDatabaseName As String)
             mvarDataSource = MyDataSource
             mvarSQL = MySQL

@@ -16,5 +16,10 @@ Public Enum SQLTableEvents
     ExecutionError
     ExecutionCancelled
     ExecutionCancelling
+    OnQueryStarted = AnalysingQuery
+    OnQueryExecuting = ExecutingQuery
+    OnQueryLoading = DisplayingCellset
+    OnQueryExecuted = ExecutionCompleted
+    OnQueryError = ExecutionError
 End Enum
 End Namespace

@@ -138,6 +138,23 @@ Partial Public Class SparklineVB
 
     End Function
 
+    ''' <summary>
+    ''' Maps the points to pixels: the largest value at the top of the chart, the smallest at the
+    ''' bottom, and _zeroHeight at the height of zero.
+    ''' </summary>
+    Private Sub Normalize()
+        Dim scale As Single = If(_range > 0, _chartheight / _range, 0.0F)
+        mvarDrawPoints = New List(Of Point)
+        _zeroHeight = _chartOffset.Y + _maxValue * scale
+        For x As Integer = 0 To _points.Count - 1
+            Dim y As Single = _points(x).Y
+            If Single.IsNaN(y) OrElse Single.IsInfinity(y) Then y = 0.0F
+            mvarDrawPoints.Add(New Point(_chartOffset.X + CInt(x * _oneValueWidth), _chartOffset.Y + CInt((_maxValue - y) * scale)))
+        Next
+        If _maxIndex < mvarDrawPoints.Count Then _maxPoint = mvarDrawPoints(_maxIndex)
+        If _minIndex < mvarDrawPoints.Count Then _minPoint = mvarDrawPoints(_minIndex)
+    End Sub
+
     Private Function CsvToValues(ByVal CsvValues As String) As List(Of Double)
 
         Dim values() As String
@@ -177,6 +194,25 @@ Partial Public Class SparklineVB
 #End Region
 
 #Region " Public Methods "
+
+    ''' <summary>
+    ''' Takes new values and a drawing region, keeping a marker's height free above and below the
+    ''' chart, and rebuilds the points that the Draw methods use.
+    ''' </summary>
+    Public Sub Recalculate(ByVal MyValues() As Double, ByVal MyRegion As Rectangle)
+        _chartOffset = MyRegion.Location
+        _chartSize = MyRegion.Size
+        mvarValues = New List(Of Double)(MyValues)
+        _points = New List(Of PointF)
+        mvarDrawPoints = New List(Of Point)
+        _pointsCount = MyValues.Length
+        If _pointsCount = 0 Then Return
+        _areaWidth = MyRegion.Width
+        _areaHeight = Math.Max(MyRegion.Height - 2 * _dotSize.Height, 1)
+        _oneValueWidth = _areaWidth / _pointsCount
+        CreatePoints(MyValues)
+        CalculatePoints(_areaWidth, _areaHeight)
+    End Sub
 
     Public Sub DrawAreaChart(ByVal MyGraphics As Graphics)
 

@@ -195,14 +195,14 @@ Public Class KPIViewerSource
         End Set
     End Property
 
-    Public Sub CancelQuery()
+    Public Sub CancelQuery() Implements IQuery.CancelQuery
     End Sub
 
-    Public Sub ChangeDataSource(ByVal MyDataSource As Cydalio.Solutions.DataSource)
+    Public Sub ChangeDataSource(ByVal MyDataSource As Cydalio.Solutions.DataSource) Implements IQuery.ChangeDataSource
     End Sub
 
 
-    Public Sub RefreshQuery()
+    Public Sub RefreshQuery() Implements IQuery.RefreshQuery
 
     End Sub
 
@@ -1156,6 +1156,14 @@ Public Class KPIViewerSource
             ' Without an explicit ID each setter gets a new GUID, so IDs differ unless they are
             ' set.
             mvarID = Cydalio.Common.Strings.GuidHelper.GetGUID(False, False)
+        End Sub
+
+        Public Sub New(ByVal MyIndex As Integer, ByVal MyKPI As Object, ByVal MySpace As String, ByVal MyID As String)
+            Me.New()
+            mvarIndex = MyIndex
+            mvarKPI = MyKPI
+            mvarSpace = MySpace
+            mvarID = MyID
         End Sub
 
         Public Property Index() As Integer
