@@ -5,10 +5,6 @@ Partial Public MustInherit Class CVReportSheet
     Inherits C1.Win.C1Command.C1DockingTabPage
     Implements Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization
 
-    Protected Overridable Sub OnKPIViewerSourceEventChanged(ByRef MySender As Source.KPIViewerSource, ByVal MyProperty As Source.KPIViewerSourceProperty, ByRef MyData As Object)
-
-    End Sub
-
     Public Overridable Sub DropItemOnPanel(ByVal MyDataObject As Object)
 
         ' A null drop is ignored.
@@ -34,14 +30,14 @@ Partial Public MustInherit Class CVReportSheet
 
                 SheetTypes = File.ReportSheetTypes
 
-                ' Counts only panel types that have a PanelSource, across every sheet and group in
+                ' Counts only panel types that have a source (Tag), across every sheet and group in
                 ' the file. For example, two groups with one sourced panel each give 2.
                 Dim PanelCount As Integer = 0
                 For Each SheetTypeItem As Cydalio.Solutions.ReportSheetType In SheetTypes
                     For Each GroupType As Cydalio.Solutions.ReportGroupType In SheetTypeItem.ReportGroupTypes
                         If GroupType.ReportPanelTypes IsNot Nothing AndAlso GroupType.ReportPanelTypes.Count > 0 Then
                             For Each PanelType As Cydalio.Solutions.ReportPanelType In GroupType.ReportPanelTypes
-                                If PanelType.PanelSource IsNot Nothing Then
+                                If PanelType.Tag IsNot Nothing Then
                                     PanelCount += 1
                                 End If
                             Next
@@ -56,20 +52,11 @@ Partial Public MustInherit Class CVReportSheet
                         For Each GroupType As Cydalio.Solutions.ReportGroupType In SheetTypeItem.ReportGroupTypes
                             If GroupType.ReportPanelTypes IsNot Nothing AndAlso GroupType.ReportPanelTypes.Count > 0 Then
                                 For Each PanelType As Cydalio.Solutions.ReportPanelType In GroupType.ReportPanelTypes
-                                    If PanelType.PanelSource IsNot Nothing Then
+                                    If PanelType.Tag IsNot Nothing Then
                                         ' The panel type reaches the Add routines only through
                                         ' Tag, so it is set before each call.
                                         mvarCurrentPanel.Tag = PanelType
-                                        ' Branches on the stored sheet type, not on the SheetType
-                                        ' property, which returns Standard unless overridden.
-                                        Select Case Me.ReportSheetType.SheetType
-                                            Case Cydalio.Solutions.ReportSheetTypeEnum.Standard
-                                                AddPanelSourceStandard(mvarCurrentPanel)
-                                            Case Cydalio.Solutions.ReportSheetTypeEnum.Business
-                                                AddPanelSourceBusiness(mvarCurrentPanel)
-                                            Case Else
-                                                AddPanelSource(mvarCurrentPanel)
-                                        End Select
+                                        AddPanelSource(mvarCurrentPanel)
                                     End If
                                 Next
                             End If

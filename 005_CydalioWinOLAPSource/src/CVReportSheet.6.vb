@@ -85,6 +85,10 @@ Partial Public MustInherit Class CVReportSheet
 
     End Sub
 
+    Protected Overridable Sub OnKPIViewerSourceEventChanged(ByRef MySender As KPIViewerSource, ByVal MyProperty As KPIViewerSourceProperty, ByRef MyData As Object)
+
+    End Sub
+
     Protected Overridable Sub OnSmartPanelDragDrop(ByVal MySender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
 
     End Sub

@@ -33,7 +33,7 @@ Partial Public MustInherit Class CVReportSheet
     ''' </summary>
     ''' <param name="MyDataObject">Pivot table that was dropped</param>
     ''' <remarks></remarks>
-    Protected Overridable Sub DropItemOnCurrentPanel(ByVal MyDataObject As Adomd.AdomdPivotTable)
+    Protected Overridable Sub DropItemOnCurrentPanel(ByVal MyDataObject As AdomdPivotTable)
 
         Dim mvarPivotTable As PivotTable
 
