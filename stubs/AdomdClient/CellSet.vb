@@ -171,13 +171,41 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private ReadOnly mValue As Object
         Private ReadOnly mFormatString As String
         Private ReadOnly mAsked As List(Of String)
+        Private ReadOnly mCoordinates As Member()
 
-        Friend Sub New(ordinal As Integer, value As Object, formatString As String, asked As List(Of String))
+        Friend Sub New(ordinal As Integer, value As Object, formatString As String, asked As List(Of String), Optional coordinates As Member() = Nothing)
             mOrdinal = ordinal
             mValue = value
             mFormatString = formatString
             mAsked = asked
+            mCoordinates = If(coordinates, New Member() {})
         End Sub
+
+        Public ReadOnly Property FormatString As String
+            Get
+                Return mFormatString
+            End Get
+        End Property
+
+        ''' <summary>The innermost member of the cell's coordinates that is not a measure; Nothing when
+        ''' the cell has none.</summary>
+        Public ReadOnly Property Member As Member
+            Get
+                Return mCoordinates.LastOrDefault(Function(m) m.Measure Is Nothing AndAlso m.Level.Hierarchy.Dimension.Kind <> DimensionTypeEnum.Measure)
+            End Get
+        End Property
+
+        ''' <summary>The value formatted by the given picture; by the cell's own format string when the
+        ''' picture is empty.</summary>
+        Public Function GetFormattedValueAsString(picture As String) As String
+            If mValue Is Nothing OrElse String.IsNullOrEmpty(picture) Then Return FormattedValue
+            Return Format(mValue, picture)
+        End Function
+
+        ''' <summary>The value: the stand-in's cube file holds no lookup lists for the lookups to name.</summary>
+        Public Function LookupValue(lookups As String) As Object
+            Return mValue
+        End Function
 
         Public ReadOnly Property Ordinal As Integer
             Get

@@ -1,6 +1,7 @@
 ' Stand-in for Analysis Services' MDX engine: a small parser and evaluator of the queries the program
 ' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
-' WHERE (slicer), NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties),
+' WHERE (slicer), WITH MEMBER (a formula over the cells: numbers, + - * /, members and tuples, Sum,
+' Aggregate, Count, Avg, Min, Max; its properties skipped) and WITH SET, NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties),
 ' CELL PROPERTIES (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
 ' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember, ranges (a:b), CrossJoin
@@ -38,6 +39,10 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private Slicer As New List(Of Member())
         ''' <summary>The current member of each hierarchy that Generate iterates.</summary>
         Private Current As New Dictionary(Of Hierarchy, Member)
+        ''' <summary>The formula of each calculated member that WITH defines.</summary>
+        Private ReadOnly Formulas As New Dictionary(Of Member, List(Of Token))
+        ''' <summary>The sets that WITH defines, taken under the slicer.</summary>
+        Private ReadOnly Sets As New Dictionary(Of String, List(Of Token))
 
         Friend Sub New(database As CubeDatabase, text As String, parameters As AdomdParameterCollection)
             Me.Database = database
@@ -151,14 +156,31 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend Function Execute() As CellSet
             If IsWord("EVALUATE") OrElse IsWord("DEFINE") Then Fail("it evaluates MDX only, not DAX")
             If IsWord("DRILLTHROUGH") Then Fail("DRILLTHROUGH is not supported")
-            If IsWord("WITH") Then Fail("calculated members and sets (WITH) are not supported")
+            Dim definitions = -1
+            If Accept("WITH") Then
+                definitions = Pos
+                SkipExpression(False)
+            End If
             Expect("SELECT")
             Dim start = Pos
-            ' The cube and the slicer come first: the axes' names resolve in the cube, their values
-            ' (TopCount, NON EMPTY...) are taken under the slicer.
-            Pos = FindCube() + 2
+            ' The cube, WITH's definitions and the slicer come first: the axes' names resolve in the
+            ' cube, their values (TopCount, NON EMPTY...) are taken under the slicer.
+            Dim from = FindCube()
+            If definitions >= 0 Then
+                Pos = definitions
+                Define()
+            End If
+            Pos = from + 2
             If Accept("WHERE") Then Slicer = ToSet(ParsePrimary())
             If Slicer.Count = 0 Then Slicer.Add(New Member() {})
+            Dim query = Tokens, afterSlicer = Pos
+            For Each definition In Sets
+                Tokens = definition.Value
+                Pos = 0
+                Names(definition.Key) = ParseSet()
+            Next
+            Tokens = query
+            Pos = afterSlicer
             Dim asked As New List(Of String)
             If Accept("CELL") Then
                 Expect("PROPERTIES")
@@ -249,13 +271,132 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         End Function
 #End Region
 
+#Region " Definitions "
+        ''' <summary>WITH's MEMBER and SET definitions, up to SELECT: a member's formula is kept for its
+        ''' cells, a set's for the slicer.</summary>
+        Private Sub Define()
+            Do
+                Dim isMember = Accept("MEMBER")
+                If Not isMember AndAlso Not Accept("SET") Then Exit Do
+                Dim parts As New List(Of String)
+                Do
+                    parts.Add(Segment(Peek))
+                    Pos += 1
+                Loop While Accept(".")
+                Dim name = String.Join(".", parts)
+                Expect("AS")
+                Dim formula As List(Of Token)
+                If Peek.Kind = Kind.Str Then
+                    formula = Tokenize(Peek.Text)
+                    Pos += 1
+                Else
+                    Dim first = Pos
+                    SkipExpression(True)
+                    formula = Tokens.GetRange(first, Pos - first)
+                    formula.Add(New Token With {.Kind = Kind.End, .Text = ""})
+                End If
+                While Accept(",") ' SOLVE_ORDER, FORMAT_STRING and the other properties
+                    SkipExpression(True)
+                End While
+                If isMember Then
+                    Names(name) = Calculated(parts, name, formula)
+                Else
+                    Sets(name) = formula
+                End If
+            Loop
+            If Not IsWord("SELECT") Then Fail("MEMBER or SET expected where '" & Peek.Text & "' stands")
+        End Sub
+
+        ''' <summary>A member under the longest known part of its name: a child of a member, else on the
+        ''' first level of a hierarchy or of a dimension's first hierarchy.</summary>
+        Private Function Calculated(parts As List(Of String), name As String, formula As List(Of Token)) As Member
+            Dim parent As Object = Nothing
+            For n = parts.Count - 1 To 1 Step -1
+                If Names.TryGetValue(String.Join(".", parts.Take(n)), parent) Then Exit For
+            Next
+            If TypeOf parent Is Dimension Then parent = DirectCast(parent, Dimension).HierarchyList(0)
+            Dim member As New Member With {.mName = parts.Last().Trim("["c, "]"c), .mUniqueName = name, .Key = name, .IsFormula = True}
+            If TypeOf parent Is Member Then
+                member.ParentMember = DirectCast(parent, Member)
+                Dim levels = member.ParentMember.Hierarchy.LevelList
+                member.Level = levels(Math.Min(levels.IndexOf(member.ParentMember.Level) + 1, levels.Count - 1))
+            ElseIf TypeOf parent Is Hierarchy Then
+                member.Level = DirectCast(parent, Hierarchy).LevelList(0)
+            Else
+                Fail("the calculated member " & name & " names no hierarchy of the cube")
+            End If
+            Formulas(member) = formula
+            Return member
+        End Function
+
+        ''' <summary>Steps over an expression to the next comma, MEMBER, SET or SELECT outside brackets
+        ''' (with stopAtComma False, to SELECT only).</summary>
+        Private Sub SkipExpression(stopAtComma As Boolean)
+            Dim depth = 0
+            While Peek.Kind <> Kind.End AndAlso Not (depth = 0 AndAlso (IsWord("SELECT") OrElse
+                    (stopAtComma AndAlso (IsSym(",") OrElse IsWord("MEMBER") OrElse IsWord("SET")))))
+                If IsSym("(") OrElse IsSym("{") Then depth += 1
+                If IsSym(")") OrElse IsSym("}") Then depth -= 1
+                Pos += 1
+            End While
+        End Sub
+
+        ''' <summary>A calculated member's cell: its formula under the other coordinates.</summary>
+        Private Function Calculate(member As Member, others As IEnumerable(Of Member)) As Object
+            Dim saved = Tokens, savedPos = Pos, savedCurrent = Current
+            Current = New Dictionary(Of Hierarchy, Member)
+            For Each m In others
+                Current(m.Hierarchy) = m
+            Next
+            Tokens = Formulas(member)
+            Pos = 0
+            Try
+                Dim result = ValueOf(ParseCondition())
+                If Peek.Kind <> Kind.End Then Fail("unexpected '" & Peek.Text & "' in the formula of " & member.UniqueName)
+                Return result
+            Finally
+                Tokens = saved
+                Pos = savedPos
+                Current = savedCurrent
+            End Try
+        End Function
+
+        ''' <summary>Sum, Aggregate, Avg, Min and Max of the set's non-empty cells (Nothing when all are
+        ''' empty), each under the current members and the expression's; Count of its tuples.</summary>
+        Private Function Summary(name As String, args As List(Of Object)) As Object
+            Dim tuples = ToSet(args(0))
+            Dim expression = If(args.Count > 1 AndAlso Not TypeOf args(1) Is String, ToSet(args(1)).FirstOrDefault(), Nothing)
+            Dim values = tuples.Select(Function(t) ValueOf(New List(Of Member()) From {t.Concat(If(expression, New Member() {})).ToArray()})).
+                Where(Function(v) v IsNot Nothing).Select(Function(v) CDbl(v)).ToList()
+            If name = "COUNT" Then Return CDbl(If(args.Count > 1 AndAlso Equals(args(1), "EXCLUDEEMPTY"), values.Count, tuples.Count))
+            If values.Count = 0 Then Return Nothing
+            Select Case name
+                Case "AVG" : Return values.Average()
+                Case "MIN" : Return values.Min()
+                Case "MAX" : Return values.Max()
+                Case Else : Return values.Sum()
+            End Select
+        End Function
+#End Region
+
 #Region " Cells "
         ''' <summary>The sum of the coordinates' measure (else the first) over the fact rows under every
         ''' other coordinate member, over each slicer tuple; Nothing when no fact row lies there.</summary>
         Private Function CellValue(coordinates As IEnumerable(Of Member)) As Object
             Dim total = 0.0, found = False
             For Each slice In Slicer
-                Dim all = coordinates.Concat(slice).ToList()
+                ' A coordinate's hierarchy takes no slicer member: a calculated slicer member's formula
+                ' reads its cells under the members it names.
+                Dim all = coordinates.Concat(slice.Where(Function(s) Not coordinates.Any(Function(c) c.Hierarchy Is s.Hierarchy))).ToList()
+                Dim formula = all.FirstOrDefault(Function(m) Formulas.ContainsKey(m))
+                If formula IsNot Nothing Then
+                    Dim calculatedValue = Calculate(formula, all.Where(Function(m) m IsNot formula))
+                    If calculatedValue IsNot Nothing Then
+                        total += CDbl(calculatedValue)
+                        found = True
+                    End If
+                    Continue For
+                End If
                 Dim measureMember = all.LastOrDefault(Function(m) m.Measure IsNot Nothing)
                 Dim measure = If(measureMember Is Nothing, Cube.MeasureList(0), measureMember.Measure)
                 Dim filters = all.Where(Function(m) m.Measure Is Nothing).ToList()
@@ -303,7 +444,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Dim value = CellValue(coordinates)
                 Dim measureMember = coordinates.Concat(Slicer(0)).LastOrDefault(Function(m) m.Measure IsNot Nothing)
                 Dim measure = If(measureMember Is Nothing, Cube.MeasureList(0), measureMember.Measure)
-                cells.Add(New Cell(cells.Count, value, measure.Format, asked))
+                cells.Add(New Cell(cells.Count, value, measure.Format, asked, coordinates))
             Next
             ' The filter axis holds the slicer and the default member of every hierarchy on no axis.
             Dim used = New HashSet(Of Hierarchy)(lists.SelectMany(Function(l) HierarchiesOf(l)).Concat(Slicer(0).Select(Function(m) m.Hierarchy)))
@@ -561,13 +702,18 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         ''' <summary>A number as it is; a member or tuple as its cell's value under the current members,
         ''' an empty cell counting 0.</summary>
         Private Function NumberOf(value As Object) As Double
-            If TypeOf value Is Double Then Return CDbl(value)
+            Dim cell = ValueOf(value)
+            Return If(cell Is Nothing, 0, CDbl(cell))
+        End Function
+
+        ''' <summary>A number as it is; a member or tuple as its cell's value under the current members,
+        ''' Nothing when the cell is empty.</summary>
+        Private Function ValueOf(value As Object) As Object
+            If value Is Nothing OrElse TypeOf value Is Double Then Return value
             If TypeOf value Is Boolean OrElse TypeOf value Is String Then Fail("a number expected")
             Dim members = ToSet(value).FirstOrDefault()
-            If members Is Nothing Then Return 0
-            Dim coordinates = Current.Where(Function(c) Not members.Any(Function(m) m.Hierarchy Is c.Key)).Select(Function(c) c.Value).Concat(members)
-            Dim cell = CellValue(coordinates)
-            Return If(cell Is Nothing, 0, CDbl(cell))
+            If members Is Nothing Then Return Nothing
+            Return CellValue(Current.Where(Function(c) Not members.Any(Function(m) m.Hierarchy Is c.Key)).Select(Function(c) c.Value).Concat(members))
         End Function
 #End Region
 
@@ -753,6 +899,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     If tuples.Count = 0 Then Return tuples
                     Dim deepest = If(args.Count > 1 AndAlso TypeOf args(1) Is Level, DirectCast(args(1), Level).Number, tuples.Max(Function(t) t(0).Level.Number))
                     Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
+                Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT"
+                    Return Summary(name, args)
                 Case "STRTOMEMBER", "STRTOSET", "STRTOTUPLE"
                     Dim saved = Tokens, savedPos = Pos
                     Tokens = Tokenize(CStr(args(0)))

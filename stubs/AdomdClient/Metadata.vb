@@ -503,6 +503,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend ReadOnly Kids As New List(Of Member)
         Friend Values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Friend Measure As Measure
+        Friend IsFormula As Boolean
         Private mLeafKeys As HashSet(Of String)
         ' Set only on the copies that a cell set's positions hold.
         Friend Drilled As Boolean
@@ -511,7 +512,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Public ReadOnly Property Type As MemberTypeEnum
             Get
                 If Measure IsNot Nothing Then Return MemberTypeEnum.Measure
+                If IsFormula Then Return MemberTypeEnum.Formula
                 Return If(Level.Kind = LevelTypeEnum.All, MemberTypeEnum.All, MemberTypeEnum.Regular)
+            End Get
+        End Property
+
+        Public ReadOnly Property LevelReference As Level
+            Get
+                Return Level
             End Get
         End Property
 

@@ -38,6 +38,11 @@ Public Class PivotMdxTests
         Dim MyMdx As String = System.Text.RegularExpressions.Regex.Replace(MyBuilder.DefaultMdx, "\s", "")
         Assert.StartsWith("WITHMEMBERStore.Geography.[MM-Store.Geography]AS'Aggregate({[Store].[Geography].[Country].&[France],[Store].[Geography].[Country].&[Germany]})'SELECT", MyMdx)
         Assert.EndsWith("FROM[Sales]WHERE(Store.Geography.[MM-Store.Geography])", MyMdx)
+        ' The folded member sums both countries' fact rows, per year.
+        MyResult.MdxCommand = MyBuilder.DefaultMdx
+        MyResult.ExecuteQuery()
+        Assert.False(MyResult.HasErrors)
+        Assert.Equal({53959.0, 41212.0}, CType(MyResult.Result, CellSet).Cells.Cast(Of Cell).Select(Function(C) CDbl(C.Value)).ToArray())
     End Sub
 
 End Class
