@@ -3,6 +3,10 @@ Imports Cydalio.Common.Constants
 Partial Public Class AdomdCulture
     Inherits ResetCulture
 
+    Public Sub New(ByVal MyLanguage As LanguageEnum)
+        MyBase.New(MyLanguage)
+    End Sub
+
     ''' <summary>
     ''' Runs the base reset first, then points the resource text at mvarCulture so on-screen strings
     ''' follow the chosen language.

@@ -6,6 +6,10 @@ Partial Public Class AdomdDrillThroughTable
 
 #Region "Creation"
 
+    Public Sub New(ByVal MySource As PivotTable)
+        MyBase.New(MySource)
+    End Sub
+
 #End Region
 
 #Region "Built In"

@@ -7,6 +7,10 @@ Imports Cydalio.Olap.Data
 Partial Public Class AdomdPowerPanelsGrid
     Inherits PowerPanelsGrid
 
+    Public Sub New(ByVal MyType As Cydalio.Solutions.PowerPanelsGridType)
+        MyBase.New(MyType)
+    End Sub
+
     ''' <summary>
     ''' Builds one member's rank trend. There are two header rows, then one row per time period.
     ''' The data columns are relative rank, rank trend, actual value and trend value.
@@ -465,7 +469,7 @@ Partial Public Class AdomdPowerPanelsGrid
         GridCommon.ClearGrid(Me)
 
         ' With type None the grid stays cleared and no query is made.
-        If Me.Type = PowerPanelsGridType.None Then
+        If Me.Type = PowerPanelsGridType.Unknown Then
             Exit Sub
         End If
 

@@ -354,7 +354,7 @@ Partial Public Class AdomdSegmentationControl
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub CallSaveCurrentMemberGraphs(ByVal target As Object, ByVal query As Object)
-        DirectCast(target, SegmentationControl).SaveCurrentMemberGraphs(DirectCast(query, SegmentationQuery))
+        DirectCast(target, AdomdSegmentationControl).SaveCurrentMemberGraphs(DirectCast(query, SegmentationQuery))
     End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
@@ -364,7 +364,7 @@ Partial Public Class AdomdSegmentationControl
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetSAContainerControl(ByVal target As Object) As Object
-        Return DirectCast(target, SegmentationControl).SAContainerControl
+        Return DirectCast(target, AdomdSegmentationControl).SAContainerControl
     End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
