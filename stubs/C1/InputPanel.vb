@@ -445,7 +445,7 @@ Namespace C1.Win.C1InputPanel
             mPrevious = now
             RaiseEvent SelectedIndexChanged(Me, e)
         End Sub
-        Friend Property SelectedOption As InputOption
+        Public Property SelectedOption As InputOption
             Get
                 Return TryCast(Combo.SelectedItem, InputOption)
             End Get

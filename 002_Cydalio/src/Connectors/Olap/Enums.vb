@@ -39,6 +39,7 @@ Namespace Connectors.Olap
         ''' </summary>
         ''' <remarks></remarks>
         MSOLAPServer_AMO
+        Unknown = None
     End Enum
 
     ''' <summary>

@@ -24,6 +24,9 @@ Namespace Connectors.Olap
         ParentChild = &H3
         ''' <summary> Unknown Origin</summary>
         UnknowOrigin = &H6
+        UserHierarchy = User
+        AttributeHierarchy = Attribute
+        ParentChildHierarchy = ParentChild
 
     End Enum
 

@@ -56,6 +56,13 @@ Namespace Connectors.Olap
         IsNotEqual = OperatorDifferent
         Between = OperatorBetween
         NotBetween = OperatorOutside
+        Equal = OperatorEqual
+        GreaterThan = OperatorMore
+        GreaterEqual = OperatorMoreOrEqual
+        Less = OperatorLess
+        LessEqual = OperatorLessOrEqual
+        NotEqual = OperatorDifferent
+        Outside = OperatorOutside
     End Enum
 
     ''' <summary>

@@ -582,6 +582,7 @@ Public Enum PivotDisplayMode
     Pivot = 1
     Table = 2
     Detail = Pivot
+    Grid = Simple
 End Enum
 
 ''' <summary>

@@ -87,36 +87,36 @@ Public Class DialogSelectLag
 
     Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
         Get
-            Dim MyValue As ColorSchemaEnum
+            Dim MyValue As Common.Constants.ColorSchemaEnum
             Select Case Me.VisualStyle
 
                 Case C1.Win.C1Ribbon.VisualStyle.Custom
 
-                    MyValue = ColorSchemaEnum.Office2003
+                    MyValue = Common.Constants.ColorSchemaEnum.Office2003
 
                 Case C1.Win.C1Ribbon.VisualStyle.Office2007Blue
 
-                    MyValue = ColorSchemaEnum.Blue
+                    MyValue = Common.Constants.ColorSchemaEnum.Blue
 
                 Case C1.Win.C1Ribbon.VisualStyle.Office2007Black
 
-                    MyValue = ColorSchemaEnum.Black
+                    MyValue = Common.Constants.ColorSchemaEnum.Black
 
                 Case C1.Win.C1Ribbon.VisualStyle.Office2007Silver
 
-                    MyValue = ColorSchemaEnum.Silver
+                    MyValue = Common.Constants.ColorSchemaEnum.Silver
 
                 Case C1.Win.C1Ribbon.VisualStyle.Office2010Blue
 
-                    MyValue = ColorSchemaEnum.Office2010Blue
+                    MyValue = Common.Constants.ColorSchemaEnum.Office2010Blue
 
                 Case C1.Win.C1Ribbon.VisualStyle.Office2010Black
 
-                    MyValue = ColorSchemaEnum.Office2010Black
+                    MyValue = Common.Constants.ColorSchemaEnum.Office2010Black
 
                 ' Any other style reports Blue.
                 Case Else
-                    MyValue = ColorSchemaEnum.Blue
+                    MyValue = Common.Constants.ColorSchemaEnum.Blue
 
             End Select
             Return MyValue
@@ -126,27 +126,27 @@ Public Class DialogSelectLag
             ' Values not listed leave the visual style unchanged.
             Select Case CInt(MyValue)
 
-                Case ColorSchemaEnum.Office2003
+                Case Common.Constants.ColorSchemaEnum.Office2003
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Custom
 
-                Case ColorSchemaEnum.Blue
+                Case Common.Constants.ColorSchemaEnum.Blue
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
 
-                Case ColorSchemaEnum.Black
+                Case Common.Constants.ColorSchemaEnum.Black
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Black
 
-                Case ColorSchemaEnum.Silver
+                Case Common.Constants.ColorSchemaEnum.Silver
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Silver
 
-                Case ColorSchemaEnum.Office2010Blue
+                Case Common.Constants.ColorSchemaEnum.Office2010Blue
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
 
-                Case ColorSchemaEnum.Office2010Black
+                Case Common.Constants.ColorSchemaEnum.Office2010Black
 
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Black
 
