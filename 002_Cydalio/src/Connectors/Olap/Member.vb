@@ -172,9 +172,13 @@ Namespace Connectors.Olap
 				Return CType(Me.Level.UniqueName, String)
 			End Get
 		End Property
+		Private mvarMemberProperties As MemberProperties
 		Public ReadOnly Property MemberProperties() As MemberProperties
 			Get
-				Return Nothing
+				' One collection per member, bound to it: a property added by name, type and value
+				' (ChildCount, IsDefault...) is also set on the member, where its readers look.
+				If mvarMemberProperties Is Nothing Then mvarMemberProperties = New MemberProperties(Me)
+				Return mvarMemberProperties
 			End Get
 		End Property
 		Public ReadOnly Property Server() As Server

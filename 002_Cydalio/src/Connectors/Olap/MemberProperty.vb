@@ -68,6 +68,13 @@ Public Class MemberProperties
         mvarShortTooltip = String.Empty
     End Sub
 
+    Private mvarOwner As BaseObject
+
+    Public Sub New(ByVal MyOwner As BaseObject)
+        Me.New()
+        mvarOwner = MyOwner
+    End Sub
+
 #End Region
 
 #Region " Properties "
@@ -105,6 +112,7 @@ Public Class MemberProperties
     End Sub
 
     Public Function Add(ByVal MyName As String, ByVal MyType As Type, ByVal MyValue As Object) As Integer
+        If mvarOwner IsNot Nothing Then mvarOwner.OlapProperties.SetProperty(MyName, MyType, MyValue)
         Return Add(New MemberProperty With {.Name = MyName, .UniqueName = MyName, .Value = MyValue})
     End Function
     ''' <summary>
