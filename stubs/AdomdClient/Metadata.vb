@@ -549,6 +549,12 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
+        Public ReadOnly Property Depth As Integer
+            Get
+                Return Level.Number
+            End Get
+        End Property
+
         Public ReadOnly Property Parent As Member
             Get
                 Return ParentMember
