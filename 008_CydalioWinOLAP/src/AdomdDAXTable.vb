@@ -237,15 +237,15 @@ Public Class AdomdDAXTable
         Handles mvarAdomdDAXResult.ExecuteCancelled
         Dim myTable As DAXTable = Me
         Me.IsBusy = False
-        Me.OnPropertyChanged(myTable, DAXTableEvents.ExecuteCancelled)
+        Me.OnPropertyChanged(myTable, DAXTableEvents.ExecutionCancelled, Nothing)
     End Sub
 
     Private Sub mvarAdomdDAXResult_ExecuteCancelling(ByRef MyCPAsynQuery As Connectors.Olap.IMDXResult) _
         Handles mvarAdomdDAXResult.ExecuteCancelling
         Dim myTable As DAXTable = Me
-        ' Busy is cleared as soon as cancelling starts, before ExecuteCancelled arrives.
+        ' Busy is cleared as soon as cancelling starts, before ExecutionCancelled arrives.
         Me.IsBusy = False
-        Me.OnPropertyChanged(myTable, DAXTableEvents.ExecuteCancelling)
+        Me.OnPropertyChanged(myTable, DAXTableEvents.ExecutionCancelling, Nothing)
     End Sub
 
     Private Sub mvarAdomdDAXResult_ExecuteComplete(ByRef MyCPAsynQuery As Connectors.Olap.IMDXResult) _
@@ -261,7 +261,7 @@ Public Class AdomdDAXTable
         ' A query that finished after being cancelled is reported as cancelled, not complete,
         ' and its rows are not loaded.
         If MyCPAsynQuery.IsCancelled Then
-            Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecuteCancelled)
+            Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecutionCancelled, Nothing)
             Exit Sub
         End If
 
@@ -273,9 +273,9 @@ Public Class AdomdDAXTable
         ' type, exits without raising an event.
         If MyCPAsynQuery.Result.GetType IsNot GetType(AdomdDataReader) Then Exit Sub
 
-        ' ExecuteComplete is raised before the rows load. LoadComplete follows after
+        ' ExecutionCompleted is raised before the rows load. DisplayedCellset follows after
         ' EndUpdate, even if loading threw.
-        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecuteComplete)
+        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecutionCompleted, Nothing)
         Me.BeginUpdate()
         Try
             myDAXResult = CType(MyCPAsynQuery.Result, AdomdDataReader)
@@ -313,7 +313,7 @@ Public Class AdomdDAXTable
         Catch ex As Exception
         End Try
         Me.EndUpdate()
-        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.LoadComplete)
+        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.DisplayedCellset, Nothing)
     End Sub
 
     Private Sub mvarAdomdDAXResult_ExecuteError(ByRef MyCPAsynQuery As Connectors.Olap.IMDXResult) _
@@ -327,17 +327,17 @@ Public Class AdomdDAXTable
         ' An error on a query that was already cancelled is reported as a cancellation,
         ' without the error.
         If myIsCancelled Then
-            Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecuteCancelled)
+            Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecutionCancelled, Nothing)
             Exit Sub
         End If
 
-        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecuteError, MyCPAsynQuery.LastError)
+        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecutionError, MyCPAsynQuery.LastError)
     End Sub
 
     Private Sub mvarAdomdDAXResult_ExecuteStart(ByRef MyCPAsynQuery As Connectors.Olap.IMDXResult) _
          Handles mvarAdomdDAXResult.ExecuteStart
         Me.IsBusy = True
-        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecuteStart)
+        Me.OnPropertyChanged(CType(Me, DAXTable), DAXTableEvents.ExecutingQuery, Nothing)
     End Sub
 #End Region
 #End Region
