@@ -28,15 +28,14 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
                 Case LanguageEnum.Czech
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("cs-CZ")
-                Case LanguageEnum.Danish
+                Case LanguageEnum.Denmark
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("da-DK")
-                Case LanguageEnum.Dutch
-                    ' Plain Dutch maps to the Belgian variant; Dutch for the Netherlands has its
-                    ' own value below.
+                Case LanguageEnum.Dutch_Belgium
+                    ' The Belgian variant; Dutch for the Netherlands has its own value below.
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("nl-BE")
-                Case LanguageEnum.DutchNetherlands
+                Case LanguageEnum.Dutch_Netherlands
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("nl-NL")
                 Case LanguageEnum.English
@@ -72,21 +71,21 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
                 Case LanguageEnum.Korean
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("ko-KR")
-                Case LanguageEnum.Norwegian
-                    ' Norwegian maps to Nynorsk; Bokmal is the separate NorwegianNB value.
+                Case LanguageEnum.Norwegian_Nynorsk
+                    ' Norwegian Nynorsk; Bokmal is the separate Norwegian_Bokmal value.
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("nn-NO")
-                Case LanguageEnum.NorwegianNB
+                Case LanguageEnum.Norwegian_Bokmal
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("nb-NO")
                 Case LanguageEnum.Polish
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("pl-PL")
-                Case LanguageEnum.PortuguesBrazil
+                Case LanguageEnum.Portuguese_Brazil
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("pt-BR")
 
-                Case LanguageEnum.Portugues
+                Case LanguageEnum.Portuguese_Portugal
 
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("pt-PT")
@@ -99,11 +98,11 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("ru-RU")
 
-                Case LanguageEnum.SerbianLatin
+                Case LanguageEnum.Serbian
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("sr-SP")
 
-                Case LanguageEnum.SerbianCyrillic
+                Case LanguageEnum.Bosnian
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("bs-BA")
 
@@ -115,7 +114,7 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("sv-SE")
 
-                Case LanguageEnum.Slovakian
+                Case LanguageEnum.Slovak
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("sk-SK")
 
@@ -141,11 +140,11 @@ Partial Public Class AdomdCulture : Inherits ResetCulture
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("uk-UA")
 
-                Case LanguageEnum.MalaysianMalaysia
+                Case LanguageEnum.Malay_Malaysia
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("ms-MY")
 
-                Case LanguageEnum.MalaysianBN
+                Case LanguageEnum.Malay_Brunei
                     mvarCulture = _
                         CultureInfo.CreateSpecificCulture("ms-BN")
 

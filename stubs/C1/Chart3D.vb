@@ -282,7 +282,7 @@ Namespace C1.Win.C1Chart3D
         Public Property TickMinor As C1Chart.TickMarksEnum
         Public ReadOnly Property MajorGrid As New Chart3DGrid()
         Public ReadOnly Property ValueLabels As New Chart3DAxisLabelsCollection()
-        Public ReadOnly Property Title As New Title()
+        Public Property Title As String = ""
     End Class
 
     Public Class Chart3DPlane
@@ -415,6 +415,19 @@ Namespace C1.Win.C1Chart3D
         End Property
         Public Property Layout As DataLayoutEnum
         Public ReadOnly Property SeriesList As New List(Of Chart3DStyle)
+
+        ''' <summary>The rectangle the grid was last drawn in (see C1Chart3D.OnPaint).</summary>
+        Friend Property DrawnArea As Rectangle
+
+        ''' <summary>The column and row of the grid cell drawn under the point (x, y), or -1 and -1 (and
+        ''' False) when the point is outside the drawn grid.</summary>
+        Public Function CoordToDataIndex(x As Integer, y As Integer, ByRef column As Integer, ByRef row As Integer) As Boolean
+            column = -1 : row = -1
+            If SetGrid Is Nothing OrElse SetGrid.RowCount = 0 OrElse SetGrid.ColumnCount = 0 OrElse Not DrawnArea.Contains(x, y) Then Return False
+            column = Math.Min(SetGrid.ColumnCount - 1, CInt(Math.Floor((x - DrawnArea.Left) * SetGrid.ColumnCount / DrawnArea.Width)))
+            row = Math.Min(SetGrid.RowCount - 1, CInt(Math.Floor((DrawnArea.Bottom - 1 - y) * SetGrid.RowCount / DrawnArea.Height)))
+            Return True
+        End Function
     End Class
 
     Public Class BarColor
@@ -632,6 +645,7 @@ Namespace C1.Win.C1Chart3D
                 Next
             Next
             If hi <= lo Then hi = lo + 1
+            ChartGroups.Group0.ChartData.DrawnArea = area
             Dim el = ChartGroups.Group0.Elevation
             Dim cw = area.Width / data.ColumnCount, rh = area.Height / data.RowCount
             For i = 0 To data.RowCount - 1
