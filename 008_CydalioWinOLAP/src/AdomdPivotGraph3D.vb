@@ -14,6 +14,10 @@ Imports Cydalio.Olap.Data
 Public Class AdomdPivotGraph3D
     Inherits PivotGraph3D
 
+    Public Sub New(ByVal MyOwner As Object)
+        MyBase.New(MyOwner)
+    End Sub
+
     ''' <summary>
     ''' With no data object the chart is cleared instead of showing the previous result.
     ''' </summary>
@@ -62,7 +66,7 @@ Public Class AdomdPivotGraph3D
     End Property
 
     ''' <summary>
-    ''' With no pivot table this reports ClientQuery. The setter ignores its value, because the mode
+    ''' With no pivot table this reports Pivot. The setter ignores its value, because the mode
     ''' always comes from the table.
     ''' </summary>
     Public Overrides Property QueryUsageMode() As Cydalio.Solutions.QueryUsageMode
@@ -72,7 +76,7 @@ Public Class AdomdPivotGraph3D
             If bDone = True Then
                 Return Me.AdomdPivotTable.QueryUsageMode
             Else
-                Return Cydalio.Solutions.QueryUsageMode.ClientQuery
+                Return Cydalio.Solutions.QueryUsageMode.Pivot
             End If
         End Get
         Set(ByVal Value As Cydalio.Solutions.QueryUsageMode)
