@@ -4,8 +4,8 @@
 ' Aggregate, Count, Avg, Min, Max; its properties skipped) and WITH SET, NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties),
 ' CELL PROPERTIES (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
-' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember, ranges (a:b), CrossJoin
-' or *, Generate, Filter (comparisons, IS, AND/OR/NOT, + - * /, .Name/.Caption/.UniqueName) and the
+' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Item(n), ranges (a:b), CrossJoin
+' or *, Generate, Filter and IIf (comparisons, IS, AND/OR/NOT, + - * /, NULL, .Name/.Caption/.UniqueName) and the
 ' functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
 ' Anything else raises AdomdErrorResponseException.
@@ -534,9 +534,19 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             ElseIf Peek.Kind = Kind.Str Then
                 Pos += 1
                 result = Tokens(Pos - 1).Text
-            ElseIf Peek.Kind = Kind.Num Then
+            ElseIf Peek.Kind = Kind.Num OrElse (IsSym("-") AndAlso Peek(1).Kind = Kind.Num) Then
+                Dim negative = Accept("-")
                 Pos += 1
-                result = Double.Parse(Tokens(Pos - 1).Text, CultureInfo.InvariantCulture)
+                result = If(negative, -1, 1) * Double.Parse(Tokens(Pos - 1).Text, CultureInfo.InvariantCulture)
+            ElseIf IsWord("IIF") AndAlso Peek(1).Text = "(" Then
+                Pos += 2
+                Dim test = Truth(ParseCondition())
+                Expect(",")
+                Dim yes = ParseCondition()
+                Expect(",")
+                Dim no = ParseCondition()
+                Expect(")")
+                result = If(test, yes, no)
             ElseIf IsWord("GENERATE") AndAlso Peek(1).Text = "(" Then
                 Pos += 2
                 result = Generate()
@@ -683,6 +693,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         ''' the value of its cell under the current members.</summary>
         Private Function ParseFactor() As Object
             If Accept("-") Then Return -NumberOf(ParseFactor())
+            If Accept("NULL") Then Return Nothing
             If IsSym("(") Then
                 Dim start = Pos
                 Pos += 1
@@ -811,6 +822,12 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                         Dim m = ToMember(current)
                         current = Singles(If(m.ParentMember Is Nothing, m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level), m.ParentMember.Kids))
                     Case "LEVEL" : current = If(TypeOf current Is Level, current, ToMember(current).Level)
+                    Case "ITEM"
+                        Expect("(")
+                        Dim index = CInt(NumberOf(ParseSum()))
+                        Expect(")")
+                        Dim tuples = ToSet(current)
+                        current = If(index >= 0 AndAlso index < tuples.Count, New List(Of Member()) From {tuples(index)}, Nothing)
                     Case "NAME", "CAPTION", "UNIQUENAME"
                         Dim named = If(TypeOf current Is MetadataObject, DirectCast(current, MetadataObject), ToMember(current))
                         Return If(word = "NAME", named.Name, If(word = "CAPTION", named.Caption, named.UniqueName))
@@ -901,6 +918,36 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
                 Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT"
                     Return Summary(name, args)
+                Case "ISEMPTY"
+                    Return ValueOf(args(0)) Is Nothing
+                Case "COALESCEEMPTY"
+                    Return args.Select(AddressOf ValueOf).FirstOrDefault(Function(v) v IsNot Nothing)
+                Case "RANK"
+                    Dim wanted = Key(ToSet(args(0)).First())
+                    Return CDbl(ToSet(args(1)).FindIndex(Function(t) Key(t) = wanted) + 1)
+                Case "LASTPERIODS"
+                    ' n periods ending at the member; a negative n, -n periods starting at it.
+                    Dim m = ToMember(args(1)), n = CInt(NumberOf(args(0)))
+                    Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level).ToList()
+                    Dim i = peers.IndexOf(m)
+                    Dim first = Math.Max(If(n >= 0, i - n + 1, i), 0), last = Math.Min(If(n >= 0, i, i - n - 1), peers.Count - 1)
+                    Return Singles(peers.Skip(first).Take(Math.Max(last - first + 1, 0)))
+                Case "PARALLELPERIOD"
+                    Return ParallelPeriod(ToLevel(args(0)), If(args.Count > 1, CInt(NumberOf(args(1))), 1), ToMember(args(2)))
+                Case "OPENINGPERIOD", "CLOSINGPERIOD"
+                    Dim level = ToLevel(args(0)), m = ToMember(args(1))
+                    Dim found = m.Hierarchy.MemberList.Where(Function(x) x.Level Is level AndAlso m.IsAncestorOrSelfOf(x)).ToList()
+                    If found.Count = 0 Then Return New List(Of Member())
+                    Return If(name = "OPENINGPERIOD", found.First(), found.Last())
+                Case "PERIODSTODATE"
+                    Dim level = ToLevel(args(0)), m = ToMember(args(1))
+                    Dim top = m
+                    While top IsNot Nothing AndAlso top.Level.Number > level.Number
+                        top = top.ParentMember
+                    End While
+                    If top Is Nothing Then Return New List(Of Member())
+                    Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level AndAlso top.IsAncestorOrSelfOf(x)).ToList()
+                    Return Singles(peers.Take(peers.IndexOf(m) + 1))
                 Case "STRTOMEMBER", "STRTOSET", "STRTOTUPLE"
                     Dim saved = Tokens, savedPos = Pos
                     Tokens = Tokenize(CStr(args(0)))
@@ -912,6 +959,28 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Select
             Fail("the function " & name & " is not supported")
             Return Nothing
+        End Function
+
+        ''' <summary>The member at the same place under the ancestor (at the level) that lies n periods
+        ''' back; an empty set when there is none.</summary>
+        Private Shared Function ParallelPeriod(level As Level, n As Integer, m As Member) As Object
+            Dim path As New List(Of Integer)
+            Dim top = m
+            While top IsNot Nothing AndAlso top.Level.Number > level.Number
+                If top.ParentMember Is Nothing Then Exit While
+                path.Insert(0, top.ParentMember.Kids.IndexOf(top))
+                top = top.ParentMember
+            End While
+            If top Is Nothing OrElse top.Level IsNot level Then Return New List(Of Member())
+            Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is level).ToList()
+            Dim j = peers.IndexOf(top) - n
+            If j < 0 OrElse j >= peers.Count Then Return New List(Of Member())
+            Dim target = peers(j)
+            For Each k In path
+                If k >= target.Kids.Count Then Return New List(Of Member())
+                target = target.Kids(k)
+            Next
+            Return target
         End Function
 
         ''' <summary>Descendants(member or set, level or distance, flag); SELF by default, LEAVES included.</summary>
