@@ -147,7 +147,7 @@ Partial Public Class PowerPanels
             Me.C1PanelSolutions.Button.Text = CaptionSolutions
             Me.C1PanelSolutions.Button.ToolTipText = CaptionSolutions
 
-            Me.SolutionsSource.Initialise()
+            Me.SolutionsSource.InitialiseControlState()
 
         End If
 
@@ -164,7 +164,7 @@ Partial Public Class PowerPanels
             Me.C1PanelReportingServices.Button.Text = CaptionReportServers
             Me.C1PanelReportingServices.Button.ToolTipText = CaptionReportServers
 
-            Me.ReportServersSource.Initialise()
+            Me.ReportServersSource.InitialiseControlState()
 
         End If
 

@@ -30,84 +30,84 @@ Partial Public Class PowerPanels
 
     ReadOnly Property CubeObjectsExplorer As CubeObjectsExplorer Implements IExplorers.CubeObjectsExplorer
         Get
-            ' The explorer is created on first read and cached in _objectExplorer. Later reads
-            ' return that same instance and never add it to ExplorerContainer again.
-            If _objectExplorer Is Nothing Then
-                _objectExplorer = New CubeObjectsExplorer(Me)
+            ' The explorer is created on first read and cached in mvarCubeObjectsExplorer. Later reads
+            ' return that same instance and never add it to DockingTabRight again.
+            If mvarCubeObjectsExplorer Is Nothing Then
+                mvarCubeObjectsExplorer = New CubeObjectsExplorer(Me)
                 ' Unlike the other explorers here, this one is given no Image.
-                _objectExplorer.Name = "Cube Objects"
-                _objectExplorer.Text = "Cube Objects"
-                ExplorerContainer.Controls.Add(_objectExplorer)
+                mvarCubeObjectsExplorer.Name = "Cube Objects"
+                mvarCubeObjectsExplorer.Text = "Cube Objects"
+                DockingTabRight.Controls.Add(mvarCubeObjectsExplorer)
                 ' It is added hidden, so reading the property never changes what the user sees.
                 ' Showing it is left to the caller.
-                _objectExplorer.Visible = False
+                mvarCubeObjectsExplorer.Visible = False
             End If
 
-            Return _objectExplorer
+            Return mvarCubeObjectsExplorer
         End Get
     End Property
 
     ReadOnly Property FilterExplorer As FilterExplorer Implements IExplorers.FilterExplorer
         Get
             ' This follows the same pattern as CubeObjectsExplorer: one instance per form, added
-            ' hidden to ExplorerContainer on first read.
-            If _filterExplorer Is Nothing Then
-                _filterExplorer = New FilterExplorer(Me)
-                _filterExplorer.Name = "Filters"
-                _filterExplorer.Text = "Filters"
-                ExplorerContainer.Controls.Add(_filterExplorer)
-                _filterExplorer.Image = Me.FilterImage
-                _filterExplorer.Visible = False
+            ' hidden to DockingTabRight on first read.
+            If mvarFilterExplorer Is Nothing Then
+                mvarFilterExplorer = New FilterExplorer(Me)
+                mvarFilterExplorer.Name = "Filters"
+                mvarFilterExplorer.Text = "Filters"
+                DockingTabRight.Controls.Add(mvarFilterExplorer)
+                mvarFilterExplorer.Image = Me.FilterImage
+                mvarFilterExplorer.Visible = False
             End If
 
-            Return _filterExplorer
+            Return mvarFilterExplorer
 
         End Get
     End Property
 
     ReadOnly Property ConditionalExplorer As ConditionalExplorer Implements IExplorers.ConditionalExplorer
         Get
-            If (_conditionalExplorer Is Nothing) Then
-                _conditionalExplorer = New ConditionalExplorer(Me)
-                _conditionalExplorer.Name = "Conditional"
-                _conditionalExplorer.Text = "Conditional"
-                ExplorerContainer.Controls.Add(_conditionalExplorer)
-                _conditionalExplorer.Image = Me.ConditionalImage
-                _conditionalExplorer.Visible = False
+            If (mvarConditionalExplorer Is Nothing) Then
+                mvarConditionalExplorer = New ConditionalExplorer(Me)
+                mvarConditionalExplorer.Name = "Conditional"
+                mvarConditionalExplorer.Text = "Conditional"
+                DockingTabRight.Controls.Add(mvarConditionalExplorer)
+                mvarConditionalExplorer.Image = Me.ConditionalImage
+                mvarConditionalExplorer.Visible = False
             End If
 
-            Return _conditionalExplorer
+            Return mvarConditionalExplorer
         End Get
     End Property
 
     ReadOnly Property SegmentationExplorer As SegmentationExplorer Implements IExplorers.SegmentationExplorer
         Get
-            If _segmentationExplorer Is Nothing Then
-                _segmentationExplorer = New SegmentationExplorer(Me)
-                _segmentationExplorer.Name = "Segmentation"
-                _segmentationExplorer.Text = "Segmentation"
-                ExplorerContainer.Controls.Add(_segmentationExplorer)
-                _segmentationExplorer.Image = Me.SegmentationImage
-                _segmentationExplorer.Visible = False
+            If mvarSegmentationExplorer Is Nothing Then
+                mvarSegmentationExplorer = New SegmentationExplorer(Me)
+                mvarSegmentationExplorer.Name = "Segmentation"
+                mvarSegmentationExplorer.Text = "Segmentation"
+                DockingTabRight.Controls.Add(mvarSegmentationExplorer)
+                mvarSegmentationExplorer.Image = Me.SegmentationImage
+                mvarSegmentationExplorer.Visible = False
             End If
 
-            Return _segmentationExplorer
+            Return mvarSegmentationExplorer
         End Get
     End Property
 
 
     ReadOnly Property DistributionExplorer As DistributionExplorer Implements IExplorers.DistributionExplorer
         Get
-            If _distributionExplorer Is Nothing Then
-                _distributionExplorer = New DistributionExplorer(Me)
-                _distributionExplorer.Name = "Distribution"
-                _distributionExplorer.Text = "Distribution"
-                ExplorerContainer.Controls.Add(_distributionExplorer)
-                _distributionExplorer.Image = Me.DistributionImage
-                _distributionExplorer.Visible = False
+            If mvarDistributionExplorer Is Nothing Then
+                mvarDistributionExplorer = New DistributionExplorer(Me)
+                mvarDistributionExplorer.Name = "Distribution"
+                mvarDistributionExplorer.Text = "Distribution"
+                DockingTabRight.Controls.Add(mvarDistributionExplorer)
+                mvarDistributionExplorer.Image = Me.DistributionImage
+                mvarDistributionExplorer.Visible = False
             End If
 
-            Return _distributionExplorer
+            Return mvarDistributionExplorer
         End Get
     End Property
 
@@ -117,79 +117,79 @@ Partial Public Class PowerPanels
     ''' </summary>
     ReadOnly Property CommentExplorer As CommentExplorer
         Get
-            If _commentExplorer Is Nothing Then
-                _commentExplorer = New CommentExplorer(Me)
-                _commentExplorer.Name = "Comments"
-                _commentExplorer.Text = "Comments"
-                ExplorerContainer.Controls.Add(_commentExplorer)
-                _commentExplorer.Image = Me.CommentImage
-                _commentExplorer.Visible = False
+            If mvarCommentExplorer Is Nothing Then
+                mvarCommentExplorer = New CommentExplorer(Me)
+                mvarCommentExplorer.Name = "Comments"
+                mvarCommentExplorer.Text = "Comments"
+                DockingTabRight.Controls.Add(mvarCommentExplorer)
+                mvarCommentExplorer.Image = Me.CommentImage
+                mvarCommentExplorer.Visible = False
             End If
 
-            Return _commentExplorer
+            Return mvarCommentExplorer
         End Get
     End Property
 
     ReadOnly Property Graph2DStylesExplorer As GraphStylesExplorer
         Get
-            If _graphStylesExplorer Is Nothing Then
-                _graphStylesExplorer = New GraphStylesExplorer(Me)
-                _graphStylesExplorer.Name = "Graph Styles"
+            If mvarGraph2DStylesExplorer Is Nothing Then
+                mvarGraph2DStylesExplorer = New GraphStylesExplorer(Me)
+                mvarGraph2DStylesExplorer.Name = "Graph Styles"
                 ' The 3D styles explorer shares this Text, so both show the caption "Styles".
-                _graphStylesExplorer.Text = "Styles"
-                ExplorerContainer.Controls.Add(_graphStylesExplorer)
-                _graphStylesExplorer.Image = Me.Graph2DStylesImage
-                _graphStylesExplorer.Visible = False
+                mvarGraph2DStylesExplorer.Text = "Styles"
+                DockingTabRight.Controls.Add(mvarGraph2DStylesExplorer)
+                mvarGraph2DStylesExplorer.Image = Me.Graph2DStylesImage
+                mvarGraph2DStylesExplorer.Visible = False
             End If
 
-            Return _graphStylesExplorer
+            Return mvarGraph2DStylesExplorer
         End Get
     End Property
 
     ReadOnly Property Graph3DStylesExplorer As Graph3DStylesExplorer
         Get
-            If _graph3DStylesExplorer Is Nothing Then
-                _graph3DStylesExplorer = New Graph3DStylesExplorer(Me)
+            If mvarGraph3DStylesExplorer Is Nothing Then
+                mvarGraph3DStylesExplorer = New Graph3DStylesExplorer(Me)
                 ' This Name is the same as the 2D styles explorer's. A lookup by key in
-                ' ExplorerContainer.Controls returns whichever of the two was added first.
-                _graph3DStylesExplorer.Name = "Graph Styles"
-                _graph3DStylesExplorer.Text = "Styles"
-                ExplorerContainer.Controls.Add(_graph3DStylesExplorer)
-                _graph3DStylesExplorer.Image = Me.Graph3DStylesImage
-                _graph3DStylesExplorer.Visible = False
+                ' DockingTabRight.Controls returns whichever of the two was added first.
+                mvarGraph3DStylesExplorer.Name = "Graph Styles"
+                mvarGraph3DStylesExplorer.Text = "Styles"
+                DockingTabRight.Controls.Add(mvarGraph3DStylesExplorer)
+                mvarGraph3DStylesExplorer.Image = Me.Graph3DStylesImage
+                mvarGraph3DStylesExplorer.Visible = False
             End If
 
-            Return _graph3DStylesExplorer
+            Return mvarGraph3DStylesExplorer
         End Get
     End Property
 
     ReadOnly Property RankTrendExplorer As RankTrendExplorer
         Get
-            If _rankTrendExplorer Is Nothing Then
-                _rankTrendExplorer = New RankTrendExplorer(Me)
-                _rankTrendExplorer.Name = "Rank Trend Analysis"
-                _rankTrendExplorer.Text = "Rank Trend"
-                ExplorerContainer.Controls.Add(_rankTrendExplorer)
-                _rankTrendExplorer.Image = Me.RankTrendImage
-                _rankTrendExplorer.Visible = False
+            If mvarRankTrendExplorer Is Nothing Then
+                mvarRankTrendExplorer = New RankTrendExplorer(Me)
+                mvarRankTrendExplorer.Name = "Rank Trend Analysis"
+                mvarRankTrendExplorer.Text = "Rank Trend"
+                DockingTabRight.Controls.Add(mvarRankTrendExplorer)
+                mvarRankTrendExplorer.Image = Me.RankTrendImage
+                mvarRankTrendExplorer.Visible = False
             End If
 
-            Return _rankTrendExplorer
+            Return mvarRankTrendExplorer
         End Get
     End Property
 
     ReadOnly Property SnapshotExplorer As SnapshotExplorer
         Get
-            If _snapshotExplorer Is Nothing Then
-                _snapshotExplorer = New SnapshotExplorer(Me)
-                _snapshotExplorer.Name = "Snapshot"
-                _snapshotExplorer.Text = "Snapshot"
-                ExplorerContainer.Controls.Add(_snapshotExplorer)
-                _snapshotExplorer.Image = Me.SnapshotImage
-                _snapshotExplorer.Visible = False
+            If mvarSnapshotExplorer Is Nothing Then
+                mvarSnapshotExplorer = New SnapshotExplorer(Me)
+                mvarSnapshotExplorer.Name = "Snapshot"
+                mvarSnapshotExplorer.Text = "Snapshot"
+                DockingTabRight.Controls.Add(mvarSnapshotExplorer)
+                mvarSnapshotExplorer.Image = Me.SnapshotImage
+                mvarSnapshotExplorer.Visible = False
             End If
 
-            Return _snapshotExplorer
+            Return mvarSnapshotExplorer
         End Get
     End Property
 
