@@ -1,12 +1,12 @@
 ' Stand-in for Analysis Services' MDX engine: a small parser and evaluator of the queries the program
 ' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
-' WHERE (slicer), WITH MEMBER (a formula over the cells: numbers, + - * /, members and tuples, Sum,
-' Aggregate, Count, Avg, Min, Max; its properties skipped) and WITH SET, NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties),
-' CELL PROPERTIES (properties beyond value, formatted value and format string come back empty), sets in braces,
+' WHERE (slicer), WITH MEMBER (a formula over the cells; its properties skipped) and WITH SET,
+' NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties), CELL PROPERTIES
+' (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
-' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Item(n), ranges (a:b), CrossJoin
-' or *, Generate, Filter and IIf (comparisons, IS, AND/OR/NOT, + - * /, NULL, .Name/.Caption/.UniqueName) and the
-' functions listed in Call.
+' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Item(n), ranges (a:b),
+' CrossJoin or *, Generate, Filter and IIf (comparisons, IS, AND/OR/NOT, + - * /, NULL,
+' .Name/.Caption/.UniqueName) and the functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
 ' Anything else raises AdomdErrorResponseException.
 Imports System.Globalization
