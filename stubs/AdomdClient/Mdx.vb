@@ -6,7 +6,7 @@
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
 ' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Item(n), ranges (a:b),
 ' CrossJoin or *, Generate, Filter and IIf (comparisons, IS, AND/OR/NOT, + - * /, NULL,
-' .Name/.Caption/.UniqueName) and the functions listed in Call.
+' .Name/.Caption/.UniqueName/.Properties("...")) and the functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
 ' Anything else raises AdomdErrorResponseException.
 Imports System.Globalization
@@ -828,6 +828,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                         Expect(")")
                         Dim tuples = ToSet(current)
                         current = If(index >= 0 AndAlso index < tuples.Count, New List(Of Member()) From {tuples(index)}, Nothing)
+                    Case "PROPERTIES"
+                        Expect("(")
+                        Dim name = Peek.Text
+                        Pos += 1
+                        If Accept(",") Then Pos += 1 ' TYPED
+                        Expect(")")
+                        Dim m = ToMember(current)
+                        Return If(m.Values.ContainsKey(name), m.Values(name), "")
                     Case "NAME", "CAPTION", "UNIQUENAME"
                         Dim named = If(TypeOf current Is MetadataObject, DirectCast(current, MetadataObject), ToMember(current))
                         Return If(word = "NAME", named.Name, If(word = "CAPTION", named.Caption, named.UniqueName))
@@ -918,6 +926,15 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
                 Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT"
                     Return Summary(name, args)
+                Case "LEFT", "RIGHT"
+                    Dim text = Convert.ToString(args(0)), n = Math.Min(CInt(NumberOf(args(1))), Convert.ToString(args(0)).Length)
+                    Return If(name = "LEFT", text.Substring(0, n), text.Substring(text.Length - n))
+                Case "INSTR"
+                    Return CDbl(Convert.ToString(args(0)).IndexOf(Convert.ToString(args(1)), StringComparison.OrdinalIgnoreCase) + 1)
+                Case "LEN"
+                    Return CDbl(Convert.ToString(args(0)).Length)
+                Case "LCASE", "UCASE"
+                    Return If(name = "LCASE", Convert.ToString(args(0)).ToLowerInvariant(), Convert.ToString(args(0)).ToUpperInvariant())
                 Case "ISEMPTY"
                     Return ValueOf(args(0)) Is Nothing
                 Case "COALESCEEMPTY"
