@@ -243,7 +243,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                         Next
                     Next
                     Cube.NamedSetList.ForEach(Sub(s) Names(s.UniqueName) = s)
-                    If Tokens(i + 1).Kind <> Kind.Name Then Fail("FROM must name a cube in brackets")
+                    If Tokens(i + 1).Kind <> Kind.Name AndAlso Tokens(i + 1).Kind <> Kind.Word Then Fail("FROM must name a cube")
                     Return i
                 End If
             Next
