@@ -28,5 +28,7 @@ Public Enum ParserObjectEnum As Integer
     CVMember = 20
     CVMdxMember = 21
     ParserWithSet = 22
+    SetItem = 23
+    RangeMember = CVRangeMember
 End Enum
 End Namespace

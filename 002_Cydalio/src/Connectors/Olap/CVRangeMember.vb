@@ -21,6 +21,12 @@ Namespace Connectors.Olap
         Private mvarUseGenerate As Boolean
         Private mvarWithMember As String
 
+        Public Sub New(ByVal MyStartMember As Member, ByVal MyEndMember As Member)
+            MyBase.New()
+            mvarStartMember = MyStartMember
+            mvarEndMember = MyEndMember
+        End Sub
+
 
         ''' <summary>
         ''' This flag only takes effect when CVParallelPeriodOption is Single; see

@@ -283,6 +283,7 @@ Namespace Connectors.Olap
         Undefined = 0
         [Global]
         [Session]
+        Temporary
     End Enum
 
     ''' <summary>
@@ -462,6 +463,7 @@ Namespace Connectors.Olap
         Server = 1
         UserDefined = 2
         OnSlicer = 3
+        CalculatedMember = UserDefined
     End Enum
 
     ''' <summary>

@@ -567,6 +567,9 @@ Public Enum PivotAxisIndex
     None = AxisIndexUndefined
     NotOnAxis = AxisIndexUndefined
     NotVisible = AxisIndexUndefined
+    AxisFilter = AxisIndexFilter
+    AxisRow = AxisIndexRow
+    AxisNone = AxisIndexUndefined
 End Enum
 
 ''' <summary>

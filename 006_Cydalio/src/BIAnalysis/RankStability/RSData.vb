@@ -177,16 +177,16 @@ Namespace BIAnalysis.RankStability
                     Return Nothing
                 ElseIf StartMemberData.Count <= 0 Then
                     Return Nothing
-                ElseIf StartMemberData(0).ServerObject Is Nothing Then
+                ElseIf StartMemberData.Item(0).ServerObject Is Nothing Then
                     Return Nothing
                 Else
-                    llNotValid = Not (StartMemberData(0).ServerObject.GetType Is GetType(Connectors.Olap.Member))
+                    llNotValid = Not (StartMemberData.Item(0).ServerObject.GetType Is GetType(Connectors.Olap.Member))
 
                     If llNotValid Then
                         Return Nothing
                     End If
 
-                    Return CType(StartMemberData(0).ServerObject, Connectors.Olap.Member)
+                    Return CType(StartMemberData.Item(0).ServerObject, Connectors.Olap.Member)
                 End If
             End Get
         End Property
@@ -202,16 +202,16 @@ Namespace BIAnalysis.RankStability
                     Return Nothing
                 ElseIf EndMemberData.Count <= 0 Then
                     Return Nothing
-                ElseIf EndMemberData(0).ServerObject Is Nothing Then
+                ElseIf EndMemberData.Item(0).ServerObject Is Nothing Then
                     Return Nothing
                 Else
-                    llNotValid = Not (EndMemberData(0).ServerObject.GetType Is GetType(Connectors.Olap.Member))
+                    llNotValid = Not (EndMemberData.Item(0).ServerObject.GetType Is GetType(Connectors.Olap.Member))
 
                     If llNotValid Then
                         Return Nothing
                     End If
 
-                    Return CType(EndMemberData(0).ServerObject, Connectors.Olap.Member)
+                    Return CType(EndMemberData.Item(0).ServerObject, Connectors.Olap.Member)
                 End If
             End Get
         End Property
@@ -258,16 +258,16 @@ Namespace BIAnalysis.RankStability
                     Return Nothing
                 ElseIf mvarMeasureData.Count <= 0 Then
                     Return Nothing
-                ElseIf mvarMeasureData(0).ServerObject Is Nothing Then
+                ElseIf mvarMeasureData.Item(0).ServerObject Is Nothing Then
                     Return Nothing
                 Else
-                    llNotValid = Not (mvarMeasureData(0).ServerObject.GetType Is GetType(Connectors.Olap.Measure))
+                    llNotValid = Not (mvarMeasureData.Item(0).ServerObject.GetType Is GetType(Connectors.Olap.Measure))
 
                     If llNotValid Then
                         Return Nothing
                     End If
 
-                    lmResults = CType(mvarMeasureData(0).ServerObject, Connectors.Olap.Measure)
+                    lmResults = CType(mvarMeasureData.Item(0).ServerObject, Connectors.Olap.Measure)
                     Return lmResults
                 End If
             End Get

@@ -16,7 +16,7 @@ Namespace Win.OLAP
         Implements INewWindow
         Implements IRemoveFromOwner
 
-        Public Sub SetStylesForGraph()
+        Public Overridable Sub SetStylesForGraph()
             Dim MyGroup As Graph.PivotGraphChartDataSeries
             Dim HasSecondaryGraph As Boolean
 

@@ -134,7 +134,7 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        Public Property PivotGraphSetting() As Cydalio.Common.Graph.PivotGraphSetting Implements IPivotGraph2D.PivotGraphSetting
+        Public Overridable Property PivotGraphSetting() As Cydalio.Common.Graph.PivotGraphSetting Implements IPivotGraph2D.PivotGraphSetting
             Get
                 Return mvarPivotGraphSetting
             End Get
@@ -149,7 +149,7 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public Property Graph2dType() As Cydalio.Common.Graph.Graph2dType Implements IPivotGraph2D.Graph2dType
+        Public Overridable Property Graph2dType() As Cydalio.Common.Graph.Graph2dType Implements IPivotGraph2D.Graph2dType
             Get
                 Return mvarGraph2dType
             End Get

@@ -32,7 +32,7 @@ Namespace Win.OLAP
         ''' Prepare styles for the table
         ''' </summary>
         ''' <remarks></remarks>
-        Protected Sub PrepareTableStyles()
+        Protected Overridable Sub PrepareTableStyles()
             ' Rebuilds the grid styles the pivot draws with. Each named look is restored from
             ' PivotStyles when a non-empty string is stored there. Otherwise it is built from
             ' defaults and saved there, so after the call PivotStyles holds a string for every

@@ -105,5 +105,6 @@ Public Enum PivotTableOperations
     ' Subcube
     RemoveSubcube
     ReplaceSubcube
+    ClearReportFilter
 End Enum
 End Namespace

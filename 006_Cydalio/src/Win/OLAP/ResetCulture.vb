@@ -11,7 +11,7 @@ Namespace Win.OLAP
     Public Class ResetCulture
         Implements ILocalization
 
-        Private mvarCulture As System.Globalization.CultureInfo
+        Protected mvarCulture As System.Globalization.CultureInfo
         Protected mvarLanguage As Cydalio.Common.Constants.LanguageEnum
 
         ''' <summary>
