@@ -15,4 +15,5 @@ Public Enum QueryUsageMode
     OLAP = Pivot
     SnapshotAnalysis = SnapShot
     DAXTable = DAX
+    Raw = Pivot
 End Enum
