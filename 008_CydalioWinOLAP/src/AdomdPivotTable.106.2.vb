@@ -20,7 +20,7 @@ Partial Public Class AdomdPivotTable
     Private Sub OnShowPopupMenuForMember(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMembers As AdomdMembers, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         Dim level As Cydalio.Connectors.Olap.Level
-        Dim member As Member
+        Dim member As Microsoft.AnalysisServices.AdomdClient.Member
         Dim mi As ToolStripMenuItem
         Dim mie As ToolStripMenuItem
         Dim axIndex As PivotAxisIndex

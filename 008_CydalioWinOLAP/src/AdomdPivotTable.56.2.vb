@@ -16,7 +16,7 @@ Partial Public Class AdomdPivotTable
         Dim strMdx As String
         Dim mnu As ToolStripMenuItem
         Dim objSelectedHierarchy As Cydalio.Connectors.Olap.Hierarchy
-        Dim objSelectedAdomdMember As Member
+        Dim objSelectedAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim objSelectedParserHierarchy As ParserHierarchy
         Dim intAxisIndex As PivotAxisIndex
         Dim objCube As Cube
@@ -31,8 +31,8 @@ Partial Public Class AdomdPivotTable
                         strMdx = ""
                         ' The Tag must be exactly an ADOMD Member. Any other Tag leaves strMdx
                         ' empty, so nothing is executed.
-                        If mnu.Tag.GetType Is GetType(Member) Then
-                            objSelectedAdomdMember = (CType(mnu.Tag, Member))
+                        If mnu.Tag.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            objSelectedAdomdMember = (CType(mnu.Tag, Microsoft.AnalysisServices.AdomdClient.Member))
                             intAxisIndex = GetTableAxisIndex(objSelectedAdomdMember)
                             ' A member that sits on neither the row nor the column axis has
                             ' nothing to expand, so the handler leaves without changing the
@@ -97,7 +97,7 @@ Partial Public Class AdomdPivotTable
         Dim mnu As ToolStripMenuItem
         Dim objAdomdFunction As ParserFunction
         Dim objSelectedHierarchy As Cydalio.Connectors.Olap.Hierarchy
-        Dim objSelectedAdomdMember As Member
+        Dim objSelectedAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim objSelectedParserHierarchy As ParserHierarchy
         Dim intAxisIndex As PivotAxisIndex
         Dim objSelectedPivotMember, objExpandedPivotMember As PivotMember
@@ -120,8 +120,8 @@ Partial Public Class AdomdPivotTable
                         End If
 
                         strMdx = ""
-                        If mnu.Tag.GetType Is GetType(Member) Then
-                            objSelectedAdomdMember = (CType(mnu.Tag, Member))
+                        If mnu.Tag.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                            objSelectedAdomdMember = (CType(mnu.Tag, Microsoft.AnalysisServices.AdomdClient.Member))
                             intAxisIndex = GetTableAxisIndex(objSelectedAdomdMember)
                             If intAxisIndex = PivotAxisIndex.None Then
                                 Return

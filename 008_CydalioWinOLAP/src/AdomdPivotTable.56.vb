@@ -19,7 +19,7 @@ Partial Public Class AdomdPivotTable
         Dim CurrentLevel As Cydalio.Connectors.Olap.Level
         Dim CurrentPivotMeasure As PivotMeasure
         Dim CurrentPivotLevel As PivotLevel
-        Dim CurrentProperty As MemberProperty
+        Dim CurrentProperty As Microsoft.AnalysisServices.AdomdClient.MemberProperty
         Dim ie As MemberPropertyCollection.Enumerator
 
         If Not Me.ShowToolTips Then

@@ -57,7 +57,7 @@ Partial Public Class AdomdPivotTable
         Dim I As Integer
         Dim MyLevel As PivotLevel
         Dim MyPosition As Position
-        Dim MyMember As Member
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim MyPwm, MyPwmX As PivotWithMember
         Dim MyEnumerator2 As PositionCollection.Enumerator
         Dim MyEnumerator As MemberCollection.Enumerator

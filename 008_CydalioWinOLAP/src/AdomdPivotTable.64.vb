@@ -31,7 +31,7 @@ Partial Public Class AdomdPivotTable
             'PROCESS EACH ROW (Hierarchy in a row position)
             '----------------------------------------------------------------------------------------------------
             For Each MyPosition As Position In MyRowAxis.Positions
-                For Each MyMember As Member In MyPosition.Members
+                For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
                     R1stLevel = CType(Me.PivotData.GetLevel(MyMember.LevelName), PivotLevel)
                     ' Members whose level PivotData cannot resolve are left blank, but their
                     ' row is still counted.
@@ -162,7 +162,7 @@ Partial Public Class AdomdPivotTable
             'PROCESS EACH ROW (Hierarchy in a row position)
             '----------------------------------------------------------------------------------------------------
             For Each MyPosition As Position In MyRowAxis.Positions
-                For Each MyMember As Member In MyPosition.Members
+                For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
                     R1stLevel = CType(Me.PivotData.GetLevel(MyMember.LevelName), PivotLevel)
                     If Not R1stLevel Is Nothing Then
                         If R1stLevel.Level Is Nothing Then

@@ -82,7 +82,7 @@ Partial Public Class AdomdPivotTable
             ' Cells are read in row order, six per member, so member n uses cells 6n to 6n+5.
             ' For example, the third member (n = 2) uses cells 12 to 17.
             For Each position As Position In MyCellSet.Axes(1).Positions
-                For Each Member As Member In position.Members
+                For Each Member As Microsoft.AnalysisServices.AdomdClient.Member In position.Members
                     IRSMember = Me.Calculator.RankStatistics.AddMember(New RSMember(Member), True)
                     IRSMember.TotalCompanyInPeerGroup = CInt(GetAdomdCellValue(MyCellSet.Cells(I)))
 

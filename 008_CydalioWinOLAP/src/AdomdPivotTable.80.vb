@@ -46,8 +46,8 @@ Partial Public Class AdomdPivotTable
         Dim sCmd As String = ""
         ' If the parent item's Tag is not exactly a Member, sCmd stays empty and no query is
         ' run.
-        If MenuItem.OwnerItem.Tag.GetType() Is GetType(Member) Then
-            Dim aMember As Member = DirectCast(MenuItem.OwnerItem.Tag, Member)
+        If MenuItem.OwnerItem.Tag.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+            Dim aMember As Microsoft.AnalysisServices.AdomdClient.Member = DirectCast(MenuItem.OwnerItem.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
             Dim AxisIndex As PivotAxisIndex = Me.GetTableAxisIndex(aMember)
             ' A result of -2 stops here, before the parser builder or the axes are changed.
             If AxisIndex = -2 Then
@@ -129,8 +129,8 @@ Partial Public Class AdomdPivotTable
         End If
         Dim aLevel As AdomdConMan.Level = DirectCast(MenuItem.Tag, AdomdConMan.Level)
         Dim sCmd As String = ""
-        If MenuItem.OwnerItem.Tag.GetType() Is GetType(Member) Then
-            Dim aMember As Member = DirectCast(MenuItem.OwnerItem.Tag, Member)
+        If MenuItem.OwnerItem.Tag.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+            Dim aMember As Microsoft.AnalysisServices.AdomdClient.Member = DirectCast(MenuItem.OwnerItem.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
             Dim AxisIndex As PivotAxisIndex = Me.GetTableAxisIndex(aMember)
             If AxisIndex = -2 Then
                 Exit Sub
@@ -190,8 +190,8 @@ Partial Public Class AdomdPivotTable
             Exit Sub
         End If
         Dim sCmd As String = ""
-        If MenuItem.Tag.GetType() Is GetType(Member) Then
-            Dim aMember As Member = DirectCast(MenuItem.Tag, Member)
+        If MenuItem.Tag.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+            Dim aMember As Microsoft.AnalysisServices.AdomdClient.Member = DirectCast(MenuItem.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
 
             Dim aPivotAxisIndex As PivotAxisIndex = Me.GetTableAxisIndex(aMember)
             If aPivotAxisIndex = -2 Then

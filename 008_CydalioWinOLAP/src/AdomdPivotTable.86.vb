@@ -138,7 +138,7 @@ Partial Public Class AdomdPivotTable
         Dim MyCellMeasureUnique As String
         Dim MyDDItem As ToolStripMenuItem
         Dim MyDDMembers As AdomdMembers
-        Dim MyMember As Member
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member
         Dim MyHierarchy As Global.Cydalio.Connectors.Olap.Hierarchy
         Dim MyPP As ParserHierarchy
         Dim MyDDAxe As PivotAxisIndex

@@ -113,7 +113,7 @@ Partial Public Class AdomdRankTrendTable
             ' 5 belong to the first and 6 to 11 to the second, so the query columns must keep this
             ' order and count.
             For Each objPosition As Position In objCellSet.Axes(1).Positions
-                For Each mvarMember As Member In objPosition.Members
+                For Each mvarMember As Microsoft.AnalysisServices.AdomdClient.Member In objPosition.Members
                     Dim ItemAttribute As IRSMember = CType(Me.RSMembers.Add(New RSMember(mvarMember), True), IRSMember)
                     ' CType from Double to Integer rounds to the nearest value with ties to even
                     ' (2.5 gives 2, 3.5 gives 4), and a value out of Integer range throws, which
