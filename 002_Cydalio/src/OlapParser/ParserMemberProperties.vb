@@ -20,7 +20,7 @@ Namespace OlapParser
         ''' <summary>
         ''' Returns Nothing unless one entry matches both names exactly, case included.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal MyName As String, ByVal MyUniqueName As String) As ParserMemberProperty
+        Default Public Overloads ReadOnly Property Item(ByVal MyName As String, ByVal MyUniqueName As String) As ParserMemberProperty
             Get
                 If Count <= 0 Then Return Nothing
                 Dim Exists As Boolean
@@ -40,7 +40,7 @@ Namespace OlapParser
         ''' Returns the first exact, case-sensitive match, so it can miss a name that differs only
         ''' in case.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal MyUniqueName As String) As ParserMemberProperty
+        Default Public Overloads ReadOnly Property Item(ByVal MyUniqueName As String) As ParserMemberProperty
             Get
                 If Count <= 0 Then Return Nothing
                 Dim Exists As Boolean

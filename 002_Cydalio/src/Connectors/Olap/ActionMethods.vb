@@ -108,7 +108,7 @@ Public Class ActionMembers
     ''' case-insensitive match and returns Nothing, not an exception, when the list is empty or has
     ''' no match.
     ''' </summary>
-    Default Public ReadOnly Property Item(Mykey As String) As ActionMember
+    Default Public Overloads ReadOnly Property Item(Mykey As String) As ActionMember
         Get
             Dim CheckingValue As Boolean
             If Not Me.Count <= 0 Then

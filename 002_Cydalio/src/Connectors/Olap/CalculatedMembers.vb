@@ -148,7 +148,7 @@ ExitProc:
 
 #Region "Default Item Overload"
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As CalculatedMember
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As CalculatedMember
         Get
 
             If Me.Count <= 0 Then GoTo ExitProc

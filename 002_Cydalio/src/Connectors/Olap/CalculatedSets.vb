@@ -131,7 +131,7 @@ Public Class CalculatedSets
     ''' <summary>
     ''' Returns the first item whose name matches, or Nothing if none does.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As CalculatedSet
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As CalculatedSet
         Get
             Dim Obj As CalculatedSet
             If Me.Count > 0 Then

@@ -117,7 +117,7 @@ Public Class LevelProperties
   ''' Returns the first entry whose Name matches ignoring case, or Nothing when none matches or the
   ''' list is empty.
   ''' </summary>
-  Default Public ReadOnly Property Item(ByVal Mykey As String) As LevelProperty
+  Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As LevelProperty
     Get
       Dim myReturn As LevelProperty = Nothing
             If Not (Me.Count <= 0) Then

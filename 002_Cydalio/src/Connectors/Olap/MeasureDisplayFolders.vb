@@ -131,7 +131,7 @@ Public Class MeasureDisplayFolders
     ''' Returns the first folder whose name matches ignoring case, or Nothing when none matches or
     ''' the list is empty.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As IMeasureDisplayFolder
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As IMeasureDisplayFolder
         Get
             Dim iReturn As IMeasureDisplayFolder
             Dim tmpMeasureDisplayFolder As IMeasureDisplayFolder

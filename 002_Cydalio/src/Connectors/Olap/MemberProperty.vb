@@ -187,7 +187,7 @@ Public Class MemberProperties
     ''' Uses the same case-insensitive rule as CheckingExistingItem and returns the first match, or
     ''' Nothing when there is none.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As Cydalio.Connectors.Olap.MemberProperty
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As Cydalio.Connectors.Olap.MemberProperty
 
         Get
             Dim exists As Boolean

@@ -71,7 +71,7 @@ Namespace Connectors.Olap
         ''' Shadows hides the inherited integer indexer on this type. Returns the first
         ''' case-insensitive match, or Nothing.
         ''' </summary>
-        Default Public Shadows ReadOnly Property Item(ByVal Mykey As String) As OlapProperty
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As OlapProperty
             Get
                 If Me.Count > 0 Then
                     For Each Obj As OlapProperty In Me

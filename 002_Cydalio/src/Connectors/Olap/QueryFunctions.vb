@@ -103,7 +103,7 @@ Namespace Connectors.Olap
         ''' Returns the first item whose DisplayName matches, ignoring case, or Nothing when there
         ''' is no match or the list is empty.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal Mykey As String) As PivotQueryFunction
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotQueryFunction
             Get
                 If Not (Me.Count > 0) Then
                     Return Nothing
@@ -272,7 +272,7 @@ Namespace Connectors.Olap
         ''' <summary>
         ''' Returns the first group whose Name matches, ignoring case, or Nothing when none does.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal Mykey As String) As PivotQueryFunctionGroup
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotQueryFunctionGroup
             Get
                 If Me.Count <= 0 Then
                     Return Nothing

@@ -51,7 +51,7 @@ Public Class PivotExceptions
     ''' Returns the first rule matching both measure and name, ignoring case, or Nothing when none
     ''' matches.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal MyMeasureName As String, ByVal Mykey As String) As PivotException
+    Default Public Overloads ReadOnly Property Item(ByVal MyMeasureName As String, ByVal Mykey As String) As PivotException
         Get
             If Me.Count <= 0 Then Return Nothing
 

@@ -203,7 +203,7 @@ Namespace Olap.Data
         ''' <summary>
         ''' Returns the first item whose name matches regardless of case, or Nothing when none does.
         ''' </summary>
-        Default Public Shadows ReadOnly Property Item(ByVal Mykey As String) As PivotProperty
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotProperty
             Get
                 If Me.Count > 0 Then
                     For Each iLayout As PivotProperty In Me

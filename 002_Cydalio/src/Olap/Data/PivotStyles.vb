@@ -70,7 +70,7 @@ Public Class PivotStyles
     ''' Returns the first style whose name matches ignoring case, or Nothing when none does; it
     ''' never throws on a missing key.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As PivotStyle
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotStyle
         Get
             With Me
                 Dim Checking As Boolean

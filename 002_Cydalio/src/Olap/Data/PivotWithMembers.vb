@@ -38,7 +38,7 @@ Namespace Olap.Data
 			End If
 			Return MyIndex
 		End Function
-		Default Public Shadows ReadOnly Property Item(ByVal Mykey As String) As PivotWithMember
+		Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotWithMember
 			Get
 				Dim MyCategory As PivotWithMember
 				Dim MyKeyO As String
