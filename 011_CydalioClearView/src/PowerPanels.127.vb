@@ -175,23 +175,23 @@ Partial Public Class PowerPanels
         Dim bReturn As Boolean
         Dim bEmpty As Boolean
 
-        Me.lblPowerPanelStatus.Text = MyText
+        Me.SBPanelStatus.Text = MyText
         bReturn = MySetProgressBar
         If bReturn Then
             ' The label is checked after assignment. Empty text sets the bar to 0 and any other
             ' text sets it to 50.
-            bEmpty = Me.lblPowerPanelStatus.Text = ""
+            bEmpty = Me.SBPanelStatus.Text = ""
             If bEmpty Then
-                Me.c1PowerPanelProgressBar.Value = 0
+                Me.SBProgressBar.Value = 0
             Else
-                Me.c1PowerPanelProgressBar.Value = 50
+                Me.SBProgressBar.Value = 50
             End If
         Else
             ' When the caller turns the progress bar off, it is reset to 0 whatever the text is.
-            Me.c1PowerPanelProgressBar.Value = 0
+            Me.SBProgressBar.Value = 0
         End If
         ' Refresh repaints at once, so the update shows even while the UI thread stays busy.
-        Me.c1PowerPanelStatusBar.Refresh()
+        Me.CVSTatusBar.Refresh()
     End Sub
 
 End Class

@@ -35,24 +35,24 @@ Partial Public Class PowerPanels
         ' Every label is reset before any early exit. Each Exit Sub below therefore leaves the
         ' placeholders, not values from the previously active document.
         Me.SetPanelProgress("", True)
-        Me.StatusBar.Text = String.Empty
+        Me.SBPanelInfo.Text = String.Empty
 
         Me.DocumentLabel.Text = "(" + My.Resources.NoDocumentText + ")"
-        Me.ServerLabel.Text = "(" + My.Resources.NoServerText + ")"
-        Me.DatabaseLabel.Text = "(" + My.Resources.NoDatabaseText + ")"
-        Me.CubeLabel.Text = "(" + My.Resources.NoCubeText + ")"
+        Me.SBPanelServer.Text = "(" + My.Resources.NoServerText + ")"
+        Me.SBPanelDatabase.Text = "(" + My.Resources.NoDatabaseText + ")"
+        Me.SBPanelCube.Text = "(" + My.Resources.NoCubeText + ")"
 
-        Me.ServerLabel.ToolTip = String.Empty
-        Me.DatabaseLabel.ToolTip = String.Empty
-        Me.CubeLabel.ToolTip = String.Empty
+        Me.SBPanelServer.ToolTip = String.Empty
+        Me.SBPanelDatabase.ToolTip = String.Empty
+        Me.SBPanelCube.ToolTip = String.Empty
 
         ' The image is assigned only while none is set, so later refreshes keep it.
         If Me.DocumentLabel.SmallImage Is Nothing Then
             Me.DocumentLabel.SmallImage = Me.ImageList.Images(23)
         End If
 
-        If Me.CubeLabel.SmallImage Is Nothing Then
-            Me.CubeLabel.SmallImage = Me.ImageList.Images(34)
+        If Me.SBPanelCube.SmallImage Is Nothing Then
+            Me.SBPanelCube.SmallImage = Me.ImageList.Images(34)
         End If
 
         Me.ServerCaptionLabel.Text = My.Resources.ServerCaption + ": "
@@ -107,10 +107,10 @@ Partial Public Class PowerPanels
                         Exit Sub
                     End If
 
-                    Me.ServerLabel.Text = pivotCube.Connection.ServerName
-                    Me.DatabaseLabel.Text = pivotCube.Database.Name
-                    Me.CubeLabel.Text = pivotCube.Name
-                    Me.CubeLabel.ToolTip = pivotTbl.CubeDescription
+                    Me.SBPanelServer.Text = pivotCube.Connection.ServerName
+                    Me.SBPanelDatabase.Text = pivotCube.Database.Name
+                    Me.SBPanelCube.Text = pivotCube.Name
+                    Me.SBPanelCube.ToolTip = pivotTbl.CubeDescription
 
                     Dim pvtData As PivotData
                     pvtData = CType(pivotTbl.PivotData, PivotData)
@@ -118,12 +118,12 @@ Partial Public Class PowerPanels
                     ' The status text is built in three appends, giving for example "Rows: 10
                     ' ,Columns: 4 ,Cells: 40". The separator " ," follows each count except the
                     ' last.
-                    Me.StatusBar.Text = My.Resources.RowsCaption + ": " + pvtData.RowCount.ToString + " ,"
+                    Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pvtData.RowCount.ToString + " ,"
 
-                    status = CType(Me.StatusBar, RibbonLabel)
+                    status = CType(Me.SBPanelInfo, RibbonLabel)
                     status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pvtData.ColumnCount.ToString + " ,"
 
-                    status = CType(Me.StatusBar, RibbonLabel)
+                    status = CType(Me.SBPanelInfo, RibbonLabel)
                     status.Text = status.Text + My.Resources.CellsCaption + ": " + pvtData.CellCount.ToString
 
                 ElseIf pivotTbl.QueryUsageMode = QueryUsageMode.Query Then
@@ -136,17 +136,17 @@ Partial Public Class PowerPanels
                         Exit Sub
                     End If
 
-                    Me.ServerLabel.Text = pivotTbl.Connection.ServerName
-                    Me.DatabaseLabel.Text = pivotTbl.Connection.DatabaseName
-                    Me.CubeLabel.Text = pivotTbl.Connection.CubeName
-                    Me.CubeLabel.ToolTip = ""
+                    Me.SBPanelServer.Text = pivotTbl.Connection.ServerName
+                    Me.SBPanelDatabase.Text = pivotTbl.Connection.DatabaseName
+                    Me.SBPanelCube.Text = pivotTbl.Connection.CubeName
+                    Me.SBPanelCube.ToolTip = ""
 
-                    Me.StatusBar.Text = My.Resources.RowsCaption + ": " + pivotTbl.DataTable.Rows.Count.ToString + " ,"
+                    Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pivotTbl.DataTable.Rows.Count.ToString + " ,"
 
-                    status = CType(Me.StatusBar, RibbonLabel)
+                    status = CType(Me.SBPanelInfo, RibbonLabel)
                     status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pivotTbl.DataTable.Columns.Count.ToString + " ,"
 
-                    status = CType(Me.StatusBar, RibbonLabel)
+                    status = CType(Me.SBPanelInfo, RibbonLabel)
                     ' Cells are columns times rows of the result table, for example 5 columns and
                     ' 12 rows give 60.
                     status.Text = status.Text + My.Resources.CellsCaption + ": " + (pivotTbl.DataTable.Columns.Count * pivotTbl.DataTable.Rows.Count).ToString
@@ -161,18 +161,18 @@ Partial Public Class PowerPanels
                 ' A Server object takes precedence over a Connection. If neither is set, the
                 ' server and database labels keep their placeholders.
                 If Not (sqlTbl.Server Is Nothing) Then
-                    Me.ServerLabel.Text = sqlTbl.Server.Name
-                    Me.DatabaseLabel.Text = sqlTbl.Server.Database.Name
+                    Me.SBPanelServer.Text = sqlTbl.Server.Name
+                    Me.SBPanelDatabase.Text = sqlTbl.Server.Database.Name
                 ElseIf Not (sqlTbl.Connection Is Nothing) Then
-                    Me.ServerLabel.Text = sqlTbl.Connection.ServerName
-                    Me.DatabaseLabel.Text = sqlTbl.Connection.DatabaseName
+                    Me.SBPanelServer.Text = sqlTbl.Connection.ServerName
+                    Me.SBPanelDatabase.Text = sqlTbl.Connection.DatabaseName
                 End If
 
                 ' SQL and DAX results report rows and columns only, with no cell count. The cube
                 ' label stays a placeholder for SQL.
-                Me.StatusBar.Text = My.Resources.RowsCaption + ": " + sqlTbl.Rows.Count.ToString + " ,"
+                Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + sqlTbl.Rows.Count.ToString + " ,"
 
-                status = CType(Me.StatusBar, RibbonLabel)
+                status = CType(Me.SBPanelInfo, RibbonLabel)
                 status.Text = status.Text + My.Resources.ColumnsCaption + ": " + sqlTbl.Cols.Count.ToString + " ,"
 
             Case TypeOf activeDoc.Content Is DAXTable
@@ -187,13 +187,13 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = daxCube.Connection.ServerName
-                Me.DatabaseLabel.Text = daxCube.Database.Name
-                Me.CubeLabel.Text = daxCube.Name
+                Me.SBPanelServer.Text = daxCube.Connection.ServerName
+                Me.SBPanelDatabase.Text = daxCube.Database.Name
+                Me.SBPanelCube.Text = daxCube.Name
 
-                Me.StatusBar.Text = My.Resources.RowsCaption + ": " + daxTbl.Rows.Count.ToString + " ,"
+                Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + daxTbl.Rows.Count.ToString + " ,"
 
-                status = CType(Me.StatusBar, RibbonLabel)
+                status = CType(Me.SBPanelInfo, RibbonLabel)
                 status.Text = status.Text + My.Resources.ColumnsCaption + ": " + daxTbl.Cols.Count.ToString + " ,"
 
             Case TypeOf activeDoc.Content Is Cydalio.BIAnalysis.Segmentation.SegmentationControl
@@ -217,10 +217,10 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = segCube.Connection.ServerName
-                Me.DatabaseLabel.Text = segCube.Database.Name
-                Me.CubeLabel.Text = segCube.Name
-                Me.CubeLabel.ToolTip = segCntrl.CubeDescription
+                Me.SBPanelServer.Text = segCube.Connection.ServerName
+                Me.SBPanelDatabase.Text = segCube.Database.Name
+                Me.SBPanelCube.Text = segCube.Name
+                Me.SBPanelCube.ToolTip = segCntrl.CubeDescription
 
             Case TypeOf activeDoc.Content Is RankTrendTable
 
@@ -241,10 +241,10 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = rtCube.Connection.ServerName
-                Me.DatabaseLabel.Text = rtCube.Database.Name
-                Me.CubeLabel.Text = rtCube.Name
-                Me.CubeLabel.ToolTip = rtTable.CubeDescription
+                Me.SBPanelServer.Text = rtCube.Connection.ServerName
+                Me.SBPanelDatabase.Text = rtCube.Database.Name
+                Me.SBPanelCube.Text = rtCube.Name
+                Me.SBPanelCube.ToolTip = rtTable.CubeDescription
 
             Case Else
 

@@ -96,18 +96,18 @@ Partial Public Class PowerPanels
     ''' open.
     ''' </summary>
     Friend Function IsDocumentsOpened(Optional ByVal MyExcludeStartPage As Boolean = False) As Boolean Implements ISolutionClientObjects.IsDocumentsOpened
-        If MyOLAPTabControl.TabPages.Count <= 0 Then
+        If DockingTabFill.TabPages.Count <= 0 Then
             IsDocumentsOpened = False
         Else
             ' With pages present but no tab selected, every check here reports nothing open.
-            If Not MyOLAPTabControl.SelectedTab Is Nothing Then
+            If Not DockingTabFill.SelectedTab Is Nothing Then
                 ' When the start page is excluded, the result is True only if at least one tab
                 ' page implements IBaseDocument.
                 If MyExcludeStartPage Then
                     Dim MyTabPage As C1.Win.C1Command.C1DockingTabPage
                     Dim MyTypeValue As System.Type
                     Dim MyContainTabs As Boolean = False
-                    For Each MyTabPage In MyOLAPTabControl.TabPages
+                    For Each MyTabPage In DockingTabFill.TabPages
                         ' GetInterface matches by full interface name; a non-null result means the
                         ' tab page is a document, which the start page is not.
                         MyTypeValue = MyTabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).ToString)
@@ -130,16 +130,16 @@ Partial Public Class PowerPanels
     ''' Reports whether a document from a solution file in this folder is open; no tab is selected.
     ''' </summary>
     Friend Function IsSolutionFileWiththisFolderOpened(ByRef MySolutionFolder As SolutionFolder) As Boolean
-        If MyOLAPTabControl.TabPages.Count <= 0 Then
+        If DockingTabFill.TabPages.Count <= 0 Then
             IsSolutionFileWiththisFolderOpened = False
         Else
-            If Not MyOLAPTabControl.SelectedTab Is Nothing Then
+            If Not DockingTabFill.SelectedTab Is Nothing Then
                 Dim MyTabPage As C1.Win.C1Command.C1DockingTabPage
                 Dim MyTypeValue As System.Type
                 Dim MySolFile As SolutionFile
                 Dim MyFoundSolution As Boolean = False
 
-                For Each MyTabPage In MyOLAPTabControl.TabPages
+                For Each MyTabPage In DockingTabFill.TabPages
                     MyTypeValue = MyTabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).ToString)
                     If MyTypeValue Is Nothing Then
                         ' Tabs that are not documents cannot carry a solution, so they are
@@ -169,15 +169,15 @@ Partial Public Class PowerPanels
     End Function
 
     Friend Function IsSolutionFileOpened(ByRef MySolutionFile As SolutionFile) As Boolean Implements ISolutionClientObjects.IsSolutionFileOpened
-        If MyOLAPTabControl.TabPages.Count <= 0 Then
+        If DockingTabFill.TabPages.Count <= 0 Then
             IsSolutionFileOpened = False
         Else
-            If Not MyOLAPTabControl.SelectedTab Is Nothing Then
+            If Not DockingTabFill.SelectedTab Is Nothing Then
                 Dim MyTabPage As C1.Win.C1Command.C1DockingTabPage
                 Dim MyTypeValue As System.Type
                 Dim MyFoundSolution As Boolean = False
 
-                For Each MyTabPage In MyOLAPTabControl.TabPages
+                For Each MyTabPage In DockingTabFill.TabPages
                     MyTypeValue = MyTabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).ToString)
                     If MyTypeValue Is Nothing Then
                         Continue For
@@ -189,7 +189,7 @@ Partial Public Class PowerPanels
                         If MyFoundSolution Then
                             ' Selecting the matching tab is a side effect: a True result leaves
                             ' that document active in the tab control.
-                            MyOLAPTabControl.SelectedTab = MyTabPage
+                            DockingTabFill.SelectedTab = MyTabPage
                             Exit For
                         End If
                     End If
@@ -208,9 +208,9 @@ Partial Public Class PowerPanels
     Friend Sub OnCloseDocument(ByRef MySolutionFile As SolutionFile) Implements ISolutionClientObjects.OnCloseDocument
         Dim MyTabPage As C1.Win.C1Command.C1DockingTabPage = Nothing
         Dim MyFoundDocument As Boolean = False
-        If MyOLAPTabControl.TabPages.Count > 0 Then
-            If Not MyOLAPTabControl.SelectedTab Is Nothing Then
-                For Each MyTabPage In MyOLAPTabControl.TabPages
+        If DockingTabFill.TabPages.Count > 0 Then
+            If Not DockingTabFill.SelectedTab Is Nothing Then
+                For Each MyTabPage In DockingTabFill.TabPages
                     If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution.GetType Is GetType(SolutionFile) Then
                         If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution, SolutionFile).Directory = MySolutionFile.Directory Then
                             MyFoundDocument = True
@@ -222,7 +222,7 @@ Partial Public Class PowerPanels
                 ' After the loop MyTabPage still holds the last page visited, so removal depends
                 ' on MyFoundDocument rather than on MyTabPage alone.
                 If MyFoundDocument AndAlso Not MyTabPage Is Nothing Then
-                    MyOLAPTabControl.TabPages.Remove(MyTabPage)
+                    DockingTabFill.TabPages.Remove(MyTabPage)
                 End If
             End If
         End If

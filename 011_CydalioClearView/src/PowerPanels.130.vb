@@ -12,11 +12,11 @@ Partial Public Class PowerPanels
     ''' </summary>
     Friend Sub OnRenameSolutionFile(ByRef MySolutionFile As SolutionFile) Implements ISolutionClientObjects.OnRenameSolutionFile
         ' Nothing is renamed while no tab is selected, even if tabs are open.
-        If Me.DockingTabDocument.TabPages.Count <= 0 Then Exit Sub
-        If Me.DockingTabDocument.SelectedTab Is Nothing Then Exit Sub
+        If Me.DockingTabFill.TabPages.Count <= 0 Then Exit Sub
+        If Me.DockingTabFill.SelectedTab Is Nothing Then Exit Sub
 
         Dim MyDocument As IBaseDocument
-        For Each MyTabDocument As C1DockingTabPage In Me.DockingTabDocument.TabPages
+        For Each MyTabDocument As C1DockingTabPage In Me.DockingTabFill.TabPages
             ' Tab pages that do not implement IBaseDocument are skipped.
             Dim MyTabDocumentInteface As Type = MyTabDocument.GetType.GetInterface(GetType(IBaseDocument).ToString)
             If Not MyTabDocumentInteface Is Nothing Then
@@ -45,10 +45,10 @@ Partial Public Class PowerPanels
     ''' or selected.
     ''' </summary>
     Friend Function IsDocumentsOpened(ByVal MyCheckDataSource As DataSource) As Boolean Implements ISolutionClientObjects.IsDocumentsOpened
-        If Me.DockingTabDocument.TabPages.Count <= 0 Then Return False
-        If Me.DockingTabDocument.SelectedTab Is Nothing Then Return False
+        If Me.DockingTabFill.TabPages.Count <= 0 Then Return False
+        If Me.DockingTabFill.SelectedTab Is Nothing Then Return False
         Dim MyDocument As IBaseDocumentHelper
-        For Each MyTabDocument As C1DockingTabPage In Me.DockingTabDocument.TabPages
+        For Each MyTabDocument As C1DockingTabPage In Me.DockingTabFill.TabPages
             Dim MyTabDocumentInteface As Type = MyTabDocument.GetType.GetInterface(GetType(IBaseDocumentHelper).ToString)
             If Not MyTabDocumentInteface Is Nothing Then
                 If MyTabDocumentInteface.IsInterface Then
@@ -149,13 +149,13 @@ Partial Public Class PowerPanels
 
     Private Sub OnRBCloseActiveDocument(ByVal MySender As Object, ByVal e As System.EventArgs)
         Try
-            If DockingTabDocument.SelectedTab Is Nothing Then Exit Sub
-            If DockingTabDocument.TabPages.Count > 0 Then
-                DockingTabDocument.TabPages.Remove(DockingTabDocument.SelectedTab)
+            If DockingTabFill.SelectedTab Is Nothing Then Exit Sub
+            If DockingTabFill.TabPages.Count > 0 Then
+                DockingTabFill.TabPages.Remove(DockingTabFill.SelectedTab)
             End If
             ' After closing, the first remaining tab is selected, not the neighbouring one.
-            If DockingTabDocument.TabPages.Count > 0 Then
-                DockingTabDocument.SelectedTab = DockingTabDocument.TabPages(0)
+            If DockingTabFill.TabPages.Count > 0 Then
+                DockingTabFill.SelectedTab = DockingTabFill.TabPages(0)
             End If
         Catch ex As Exception
 
@@ -164,8 +164,8 @@ Partial Public Class PowerPanels
 
     Private Sub OnRBCloseAllDocuments(ByVal MySender As Object, ByVal e As System.EventArgs)
         Try
-            If DockingTabDocument.TabPages.Count > 0 Then
-                DockingTabDocument.TabPages.Clear()
+            If DockingTabFill.TabPages.Count > 0 Then
+                DockingTabFill.TabPages.Clear()
             End If
             ' Runs even when no tab was open.
             Me.OnLeaveActiveDocument(Nothing, EventArgs.Empty)

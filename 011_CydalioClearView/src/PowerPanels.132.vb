@@ -165,24 +165,24 @@ Partial Public Class PowerPanels
 
                     Select Case MyValue
                         Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Custom
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
                         Case ColorSchemaEnum.Office2007Black
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
                         Case ColorSchemaEnum.Office2007Silver
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
                         Case ColorSchemaEnum.Office2010Blue
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Blue
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Blue
                         Case ColorSchemaEnum.Office2010Silver
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
                         Case ColorSchemaEnum.Office2010Black
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Black
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Black
                         Case ColorSchemaEnum.Windows7
                             ' Windows7 has its own ribbon style, but the docking tabs use
                             ' Office2010Silver for it.
-                            dckMainTabs.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
+                            DockingTabFill.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
                     End Select
 
-                    dckMainTabs.Font = New Font("Trebuchet MS", 12.0F, FontStyle.Bold, GraphicsUnit.Point, CType(238, Byte))
+                    DockingTabFill.Font = New Font("Trebuchet MS", 12.0F, FontStyle.Bold, GraphicsUnit.Point, CType(238, Byte))
 
                     If dckDocuments.TabPages.Count > 0 Then
                         For Each tabPage As C1.Win.C1Command.C1DockingTabPage In dckDocuments.TabPages
@@ -232,29 +232,29 @@ Partial Public Class PowerPanels
                             ToolStripManager.Renderer = New Cydalio.Win.Controls.Office2007Renderer.Office2007Renderer
                     End Select
 
-                    If m_SuperTooltip IsNot Nothing Then
+                    If mvarC1SuperTooltip IsNot Nothing Then
 
                         ' Windows7 has no case here, so the tooltip keeps its previous colours.
                         ' Custom reads as Office2007Blue and gets the blue style.
                         Select Case Me.ColorSchema
                             Case ColorSchemaEnum.Office2007Blue
-                                m_SuperTooltip.ForeColor = Color.MidnightBlue
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
+                                mvarC1SuperTooltip.ForeColor = Color.MidnightBlue
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
                             Case ColorSchemaEnum.Office2010Blue
-                                m_SuperTooltip.ForeColor = Color.MidnightBlue
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
+                                mvarC1SuperTooltip.ForeColor = Color.MidnightBlue
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Blue
                             Case ColorSchemaEnum.Office2007Silver
-                                m_SuperTooltip.ForeColor = Color.Black
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                                mvarC1SuperTooltip.ForeColor = Color.Black
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
                             Case ColorSchemaEnum.Office2010Silver
-                                m_SuperTooltip.ForeColor = Color.Black
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                                mvarC1SuperTooltip.ForeColor = Color.Black
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
                             Case ColorSchemaEnum.Office2007Black
-                                m_SuperTooltip.ForeColor = Color.DimGray
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                                mvarC1SuperTooltip.ForeColor = Color.DimGray
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
                             Case ColorSchemaEnum.Office2010Black
-                                m_SuperTooltip.ForeColor = Color.DimGray
-                                m_SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
+                                mvarC1SuperTooltip.ForeColor = Color.DimGray
+                                mvarC1SuperTooltip.BackgroundGradient = C1.Win.C1SuperTooltip.BackgroundGradient.Silver
                         End Select
 
                     End If

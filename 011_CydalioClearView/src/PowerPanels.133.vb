@@ -43,8 +43,8 @@ Partial Public Class PowerPanels
             If Not mvarToolTips = MyValue Then
                 mvarToolTips = MyValue
                 mvarC1SuperTooltip.Active = MyValue
-                If MainDockingTab.TabPages.Count > 0 Then
-                    For Each myObj As C1.Win.C1Command.C1DockingTabPage In MainDockingTab.TabPages
+                If DockingTabFill.TabPages.Count > 0 Then
+                    For Each myObj As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                         ' Only tab pages whose runtime type implements ISuperToolTip get the
                         ' new setting; all other pages are skipped.
                         Dim myInterface As Type = myObj.GetType.GetInterface(GetType(Cydalio.Common.ISuperToolTip).FullName)

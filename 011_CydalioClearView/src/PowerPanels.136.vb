@@ -29,8 +29,8 @@ Partial Public Class PowerPanels
         If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
 
         p = Nothing
-        If Me.DockingTabs.TabPages.Count > 0 Then
-            For Each objActiveTab In Me.DockingTabs.TabPages
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabFill.TabPages
                 objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
                 If objType IsNot Nothing AndAlso objType.IsInterface Then
                     Oldpage = CType(objActiveTab, IBaseDocument)
@@ -96,8 +96,8 @@ Partial Public Class PowerPanels
             Return False
         End If
 
-        If Me.DockingTabs.TabPages.Count > 0 Then
-            For Each objActiveTab In Me.DockingTabs.TabPages
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabFill.TabPages
                 objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
                 If objType IsNot Nothing AndAlso objType.IsInterface Then
                     Oldpage = CType(objActiveTab, IBaseDocument)
@@ -149,8 +149,8 @@ Partial Public Class PowerPanels
             Return False
         End If
 
-        If Me.DockingTabs.TabPages.Count > 0 Then
-            For Each objActiveTab In Me.DockingTabs.TabPages
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabFill.TabPages
                 objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
                 If objType IsNot Nothing AndAlso objType.IsInterface Then
                     Oldpage = CType(objActiveTab, IBaseDocument)

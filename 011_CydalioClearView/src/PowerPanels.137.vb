@@ -21,22 +21,22 @@ Partial Public Class PowerPanels
 
     Private Sub OnRBStartPage(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 
-        If dckStartPage Is Nothing Then
+        If DCStartPage Is Nothing Then
             Return
         End If
 
-        ' The start page may have been removed from pnlMain. If it is not among its tab pages, it
+        ' The start page may have been removed from DockingTabFill. If it is not among its tab pages, it
         ' is added back before being selected.
-        If pnlMain.TabPages.Count > 0 Then
-            If pnlMain.TabPages.Contains(dckStartPage) Then
-                pnlMain.SelectedTab = dckStartPage
+        If DockingTabFill.TabPages.Count > 0 Then
+            If DockingTabFill.TabPages.Contains(DCStartPage) Then
+                DockingTabFill.SelectedTab = DCStartPage
             Else
-                pnlMain.Controls.Add(dckStartPage)
-                pnlMain.SelectedTab = dckStartPage
+                DockingTabFill.Controls.Add(DCStartPage)
+                DockingTabFill.SelectedTab = DCStartPage
             End If
         Else
-            pnlMain.Controls.Add(dckStartPage)
-            pnlMain.SelectedTab = dckStartPage
+            DockingTabFill.Controls.Add(DCStartPage)
+            DockingTabFill.SelectedTab = DCStartPage
         End If
 
     End Sub
@@ -47,7 +47,7 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        If dckStartPage Is Nothing Then
+        If DCStartPage Is Nothing Then
             Return
         End If
 
@@ -55,7 +55,7 @@ Partial Public Class PowerPanels
         ' OnRBStartPage ignores its sender, so Nothing is passed.
         OnRBStartPage(Nothing, EventArgs.Empty)
 
-        CType(dckStartPage, DockStartPage).AddReportGroup(True)
+        CType(DCStartPage, DockStartPage).AddReportGroup(True)
 
     End Sub
 
@@ -65,7 +65,7 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        If dckStartPage Is Nothing Then
+        If DCStartPage Is Nothing Then
             Return
         End If
 
@@ -75,20 +75,20 @@ Partial Public Class PowerPanels
         ' node size unchanged, but the page is still refreshed.
         Select Case True
             Case MySender Is RBNodeSizeSmall
-                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Small
+                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Small
             Case MySender Is RBNodeSizeMedium
-                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Medium
+                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Medium
             Case MySender Is RBNodeSizeLarge
-                dckStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Large
+                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Large
         End Select
 
-        dckStartPage.Refresh()
+        DCStartPage.Refresh()
 
     End Sub
 
     Private Sub RGStartPage_DialogLauncherClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If dckStartPage Is Nothing Then
+        If DCStartPage Is Nothing Then
             Return
         End If
 
@@ -192,11 +192,11 @@ Partial Public Class PowerPanels
 
     Private Sub InitialiseStartPage()
 
-        ' Each call creates a new start page and adds it to pnlMain.
-        dckStartPage = New DockStartPage(Me)
-        dckStartPage.Text = My.Resources.StartPageCaption
-        pnlMain.Controls.Add(dckStartPage)
-        dckStartPage.Show()
+        ' Each call creates a new start page and adds it to DockingTabFill.
+        DCStartPage = New DockStartPage(Me)
+        DCStartPage.Text = My.Resources.StartPageCaption
+        DockingTabFill.Controls.Add(DCStartPage)
+        DCStartPage.Show()
 
     End Sub
 

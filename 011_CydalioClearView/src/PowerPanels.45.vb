@@ -112,8 +112,8 @@ Partial Public Class PowerPanels
             If String.IsNullOrEmpty(mvarDocumentTypeName) Then Exit Sub
 
             mvarSmartPanel = Nothing
-            If Me.DockingTabs.TabPages.Count > 0 Then
-                For Each mvarDockingTabPage In Me.DockingTabs.TabPages
+            If Me.DockingTabFill.TabPages.Count > 0 Then
+                For Each mvarDockingTabPage In Me.DockingTabFill.TabPages
                     ' The interface check guards the DirectCast below, so pages not implementing
                     ' IBaseDocument are skipped instead of throwing.
                     mvarType = mvarDockingTabPage.[GetType]().GetInterface(GetType(IBaseDocument).FullName)

@@ -455,8 +455,8 @@ Partial Public Class PowerPanels
             ' before any page or form is asked to re-localize.
             mvarLanguage.Refresh()
             Dim culture As Cydalio.Win.Connection.ConnectonCulture = CType(mvarLanguage.Culture, Cydalio.Win.Connection.ConnectonCulture)
-            If MainDockingTab.TabPages.Count > 0 Then
-                For Each tabPage In MainDockingTab.TabPages
+            If DockingTabFill.TabPages.Count > 0 Then
+                For Each tabPage In DockingTabFill.TabPages
                     ' The interface is looked up by its simple name. Pages that do not
                     ' implement it are left as they are. Only matching pages are cast and
                     ' reset.

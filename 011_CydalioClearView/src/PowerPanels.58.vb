@@ -46,8 +46,8 @@ Partial Public Class PowerPanels
 
 					dr = New DockMultiReport(Me, myReportSheetTypes)
 					dr.Text = "Web Action"
-					MainDock.TabPages.Add(dr)
-					MainDock.SelectedTab = dr
+					DockingTabFill.TabPages.Add(dr)
+					DockingTabFill.SelectedTab = dr
 					IsDocumentChanged = False
 					dr.Focus()
 				Case ActionTypeEnum.ActionTypeHtml
@@ -100,8 +100,8 @@ Partial Public Class PowerPanels
 			Else
 				dr.Text = MyReport.Name
 			End If
-			MainDock.TabPages.Add(dr)
-			MainDock.SelectedTab = dr
+			DockingTabFill.TabPages.Add(dr)
+			DockingTabFill.SelectedTab = dr
 			IsDocumentChanged = False
 			dr.Focus()
 		End If
@@ -148,8 +148,8 @@ Partial Public Class PowerPanels
 				DockMultiControl.Text = MySolutionFile.Name
 			End If
 
-			MainDock.TabPages.Add(DockMultiControl)
-			MainDock.SelectedTab = DockMultiControl
+			DockingTabFill.TabPages.Add(DockMultiControl)
+			DockingTabFill.SelectedTab = DockMultiControl
 			Me.AddRecentFile(MySolutionFile.FileName)
 			IsDocumentChanged = False
 			DockMultiControl.Focus()
@@ -163,8 +163,8 @@ Partial Public Class PowerPanels
 		Dim DockMultiControl As DockMultiReport
 		DockMultiControl = New DockMultiReport(Me, MyReportSheetTypes)
 		DockMultiControl.Text = "New Report"
-		MainDock.TabPages.Add(DockMultiControl)
-		MainDock.SelectedTab = DockMultiControl
+		DockingTabFill.TabPages.Add(DockMultiControl)
+		DockingTabFill.SelectedTab = DockMultiControl
 		IsDocumentChanged = False
 		If MyExecute = True Then
 			DockMultiControl.Focus()
@@ -191,8 +191,8 @@ Partial Public Class PowerPanels
 			MyActiveControl.Text = "New Report"
 		End If
 
-		MainDock.TabPages.Add(MyActiveControl)
-		MainDock.SelectedTab = MyActiveControl
+		DockingTabFill.TabPages.Add(MyActiveControl)
+		DockingTabFill.SelectedTab = MyActiveControl
 		IsDocumentChanged = False
 		If MyExecute = True Then
 			MyActiveControl.Focus()

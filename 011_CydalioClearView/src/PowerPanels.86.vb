@@ -130,11 +130,11 @@ Partial Public Class PowerPanels
             If (mvarMyResult = System.Windows.Forms.DialogResult.No) Then Exit Sub
             ' With no tab pages or no selected tab, the panels are not touched, but the server is
             ' still disposed below.
-            If Me.MainDockingTab.TabPages.Count <= 0 Then Exit Try
-            If Me.MainDockingTab.SelectedTab Is Nothing Then Exit Try
+            If Me.DockingTabFill.TabPages.Count <= 0 Then Exit Try
+            If Me.DockingTabFill.SelectedTab Is Nothing Then Exit Try
             Me.Cursor = Cursors.WaitCursor
             Me.SetPanelProgress("Disconnecting from the Report Server '" & MyServer.Address & "'")
-            For Each mvarMyPage In Me.MainDockingTab.TabPages
+            For Each mvarMyPage In Me.DockingTabFill.TabPages
                 ' Pages that do not implement IBaseDocumentHelper are skipped.
                 mvarType = mvarMyPage.GetType.GetInterface(GetType(IBaseDocumentHelper).ToString)
                 If Not mvarType Is Nothing AndAlso mvarType.IsInterface Then
