@@ -9,10 +9,10 @@ Partial Public Class AdomdPivotTable
 
     Public Property AdomdMDXResult() As AdomdMDXResult
         Get
-            Return MyServerResult
+            Return mvarAdomdMDXResult
         End Get
         Set(ByVal value As AdomdMDXResult)
-            MyServerResult = value
+            mvarAdomdMDXResult = value
         End Set
     End Property
 

@@ -21,14 +21,14 @@ Partial Public Class AdomdPivotTable
         ' The caption is used as is while no measure has it; otherwise the first free numeric
         ' suffix wins. If "Sales % of Parent" and "Sales % of Parent 1" exist, the result is
         ' "Sales % of Parent 2".
-        If Me.DataSourceConnector.Measures.Item("[Measures].[" & strResult & "]") Is Nothing Then
+        If Me.Cube.Measures.Item("[Measures].[" & strResult & "]") Is Nothing Then
             Return strResult
         End If
 
         For i = 1 To 100000
 
             ' try countryParent 1
-            If Me.DataSourceConnector.Measures.Item("[Measures].[" & strResult & " " & i.ToString & "]") Is Nothing Then
+            If Me.Cube.Measures.Item("[Measures].[" & strResult & " " & i.ToString & "]") Is Nothing Then
                 Return strResult & " " & i.ToString
             End If
 

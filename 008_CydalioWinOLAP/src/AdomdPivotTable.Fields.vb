@@ -6,4 +6,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private mvarCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet
 
+    ''' <summary>The rank stability data the RSData property keeps.</summary>
+    Private mvarRSData As Cydalio.BIAnalysis.RankStability.RSData
+
 End Class
