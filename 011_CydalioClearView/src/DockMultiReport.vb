@@ -212,7 +212,7 @@ Partial Public Class DockMultiReport
         NewSheet.Name = MyReportSheet.Name
         NewSheet.Text = MyReportSheet.Caption
         SheetSource.Controls.Add(NewSheet)
-        NewSheet.Init()
+        NewSheet.InitialiseControls()
         If MyShow Then
             ' By default the sheet is added without becoming current.
             SheetSource.CurrentSheet = NewSheet
@@ -233,7 +233,7 @@ Partial Public Class DockMultiReport
                     NewSheet.Name = NewReportSheet.Name
                     SheetSource.Controls.Add(NewSheet)
 
-                    NewSheet.Init()
+                    NewSheet.InitialiseControls()
 
                     SheetSource.CurrentSheet = NewSheet
                     NewSheet.Refresh()

@@ -147,9 +147,9 @@ Partial Public Class PowerPanels
                         Continue For
                     End If
                     ' Documents without a solution never match.
-                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution Is Nothing
+                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing
                     If MyFoundSolution Then
-                        MySolFile = CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution, SolutionFile)
+                        MySolFile = CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution, SolutionFile)
                         ' A folder counts as open when any document's solution file shares its
                         ' FullDirectory.
                         MyFoundSolution = MySolFile.FullDirectory = MySolutionFolder.FullDirectory
@@ -182,10 +182,10 @@ Partial Public Class PowerPanels
                     If MyTypeValue Is Nothing Then
                         Continue For
                     End If
-                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution Is Nothing
+                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing
                     If MyFoundSolution Then
                         ' Files are matched by Directory, not by file name.
-                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution.Directory = MySolutionFile.Directory
+                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution.Directory = MySolutionFile.Directory
                         If MyFoundSolution Then
                             ' Selecting the matching tab is a side effect: a True result leaves
                             ' that document active in the tab control.
@@ -211,8 +211,8 @@ Partial Public Class PowerPanels
         If DockingTabFill.TabPages.Count > 0 Then
             If Not DockingTabFill.SelectedTab Is Nothing Then
                 For Each MyTabPage In DockingTabFill.TabPages
-                    If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution.GetType Is GetType(SolutionFile) Then
-                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Solution, SolutionFile).Directory = MySolutionFile.Directory Then
+                    If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution.GetType Is GetType(SolutionFile) Then
+                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution, SolutionFile).Directory = MySolutionFile.Directory Then
                             MyFoundDocument = True
                             Exit For
                         End If

@@ -76,7 +76,7 @@ Partial Public Class PowerPanels
 
         MySender2 = Me
         'Shows the save dialog
-        Dim MyDialogSave As New DialogSave(MySender2, MyDocument.Solution)
+        Dim MyDialogSave As New DialogSave(MySender2, MyDocument.CurrentSolution)
 
         Try
             MyDialogSave.ShowSaveDialog(Me)
@@ -128,7 +128,7 @@ Partial Public Class PowerPanels
 
         MySender2 = Me
         'Shows the save dialog
-        Dim MyDialogSave As New DialogSave(MySender2, MyDocument.Solution)
+        Dim MyDialogSave As New DialogSave(MySender2, MyDocument.CurrentSolution)
         Try
             ' Save As always shows the dialog, prefilled with the current name when there is one.
             If MyDocument.SolutionFile IsNot Nothing Then

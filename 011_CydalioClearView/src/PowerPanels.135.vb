@@ -71,7 +71,7 @@ Partial Public Class PowerPanels
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
                     Dim myDoc As Cydalio.Win.OLAP.Source.IBaseDocument = p
-                    b = myDoc.ContainsPanel(MyId)
+                    b = myDoc.IsPanelPresent(MyId)
                     If b Then
                         Return myDoc
                     End If
@@ -90,7 +90,7 @@ Partial Public Class PowerPanels
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
                     Dim myDoc As Cydalio.Win.OLAP.Source.IBaseDocument = p
-                    b = myDoc.ContainsPanel(MyId)
+                    b = myDoc.IsPanelPresent(MyId)
                     If b Then
                         ' If this document returns no sheet, the search goes on with the later
                         ' pages.
@@ -116,7 +116,7 @@ Partial Public Class PowerPanels
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
                     Dim myDoc As Cydalio.Win.OLAP.Source.IBaseDocument = p
-                    b = myDoc.ContainsPanel(MyId)
+                    b = myDoc.IsPanelPresent(MyId)
                     If b Then
                         ' If this document holds the identifier but returns no panel, later pages
                         ' are still searched.
@@ -177,7 +177,7 @@ Partial Public Class PowerPanels
                 bCheck = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If bCheck Then
                     Dim myDoc As Cydalio.Win.OLAP.Source.IBaseDocument = p
-                    bCheck = myDoc.ContainsPanel(cl.PanelID)
+                    bCheck = myDoc.IsPanelPresent(cl.PanelID)
                     If bCheck Then
                         myPanel = myDoc.GetPanelByID(cl.PanelID)
                         bCheck = (Not myPanel Is Nothing)

@@ -34,7 +34,7 @@ Partial Public Class PowerPanels
                 objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
                 If objType IsNot Nothing AndAlso objType.IsInterface Then
                     Oldpage = CType(objActiveTab, IBaseDocument)
-                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
                         ' The first open tab whose panel with this ID casts to a SmartPanel wins.
                         ' If the result is Nothing, the search goes on to the next tab.
                         p = CType(Oldpage.GetPanelByID(objCopyPanelData.PanelID), SmartPanel)
@@ -103,7 +103,7 @@ Partial Public Class PowerPanels
                     Oldpage = CType(objActiveTab, IBaseDocument)
                     ' True only while the copied panel still exists in an open tab. Once its
                     ' source tab is closed, the members can no longer be pasted.
-                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
                         Return True
                     End If
                 End If
@@ -154,7 +154,7 @@ Partial Public Class PowerPanels
                 objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
                 If objType IsNot Nothing AndAlso objType.IsInterface Then
                     Oldpage = CType(objActiveTab, IBaseDocument)
-                    If Oldpage.IsPanelExists(objCopyPanelData.PanelID) Then
+                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
                         Return True
                     End If
                 End If

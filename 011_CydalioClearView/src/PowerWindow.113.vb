@@ -71,7 +71,7 @@ Partial Public Class PowerWindow
         If isValid Then
             ' DirectCast throws if the active sheet is not a CVReportSheet, so any sheet reaching
             ' this point must be one or Nothing.
-            activeSheet = DirectCast(pdoc.ActiveSheet, CVReportSheet)
+            activeSheet = DirectCast(pdoc.CurrentSheet, CVReportSheet)
         End If
 
         isValid = activeSheet IsNot Nothing

@@ -115,7 +115,7 @@ Partial Class PowerWindow
                     MyDocument = MyPage
                     ' The first document holding the panel wins; a panel ID found in several
                     ' documents resolves to the earliest page.
-                    If MyDocument.ContainsPanel(MyId) Then
+                    If MyDocument.IsPanelPresent(MyId) Then
                         Return MyDocument
                     End If
                 End If
@@ -141,7 +141,7 @@ Partial Class PowerWindow
 
                 If MyInterface IsNot Nothing AndAlso MyInterface.IsInterface Then
                     MyDocument = MyPage
-                    If MyDocument.ContainsPanel(MyId) Then
+                    If MyDocument.IsPanelPresent(MyId) Then
                         MySheet = MyDocument.GetSheetByPanelID(MyId)
                         ' If a document reports the panel but gives no sheet, the search goes on
                         ' to the next page.

@@ -35,7 +35,7 @@ Partial Public Class PowerWindow
 
                 ' Only the first layout returned for the default dashboard is used. When none
                 ' is returned, no sheet is added.
-                myDashboardResults = PPCommonRoutines.GetReportSheetTypes(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, myDocument.Solution)
+                myDashboardResults = PPCommonRoutines.GetReportSheetTypes(Cydalio.Win.OLAP.Source.CVDashboardLayoutEnum.Default, myDocument.CurrentSolution)
 
                 If myDashboardResults.Count > 0 Then
                     myDocument.AddReportSheet(myDashboardResults(0), True)
@@ -174,7 +174,7 @@ Partial Public Class PowerWindow
                     ' DirectCast throws if the active sheet is not a CVReportSheet. The Catch
                     ' below swallows that, and no report tab is created. A Nothing active
                     ' sheet passes the cast and also creates nothing.
-                    mySheet = DirectCast(myDocument.ActiveSheet, Cydalio.Win.OLAP.Source.CVReportSheet)
+                    mySheet = DirectCast(myDocument.CurrentSheet, Cydalio.Win.OLAP.Source.CVReportSheet)
 
                     If mySheet IsNot Nothing Then
                         myReportSheetType = mySheet.ReportSheetType
@@ -284,9 +284,9 @@ Partial Public Class PowerWindow
                 If MySender Is RibbonItem_Home_Rename_Title OrElse MySender Is RibbonItem_Home_Rename_Title_Menu Then
                     ' Reading the old name requires an active sheet with at least one title.
                     ' This read sits outside the Try below.
-                    myOldName = myDocument.ActiveSheet.Layout.Titles(0).Caption
+                    myOldName = myDocument.CurrentSheet.Layout.Titles(0).Caption
                 ElseIf MySender Is RibbonItem_Home_Rename_Sheet Then
-                    myOldName = myDocument.ActiveSheet.Text
+                    myOldName = myDocument.CurrentSheet.Text
                 End If
 
                 Using myDialog As New DialogRename(LocalizationResources, myOldName, Nothing)
@@ -304,9 +304,9 @@ Partial Public Class PowerWindow
                     ' renaming "Sales" to "sales" is applied.
                     If Not String.IsNullOrEmpty(myNewName) AndAlso Not String.Equals(myNewName, myOldName) Then
                         If MySender Is RibbonItem_Home_Rename_Title OrElse MySender Is RibbonItem_Home_Rename_Title_Menu Then
-                            myDocument.ActiveSheet.Layout.Titles(0).Caption = myNewName
+                            myDocument.CurrentSheet.Layout.Titles(0).Caption = myNewName
                         ElseIf MySender Is RibbonItem_Home_Rename_Sheet Then
-                            myDocument.ActiveSheet.Text = myNewName
+                            myDocument.CurrentSheet.Text = myNewName
                         End If
                     End If
                 Catch ex As Exception
@@ -322,7 +322,7 @@ Partial Public Class PowerWindow
                     Return
                 End If
 
-                Using myDialog As New DialogSave(PowerPanel, myDocument.Solution)
+                Using myDialog As New DialogSave(PowerPanel, myDocument.CurrentSolution)
                     ' The dialog starts from the document's current file name, when it has
                     ' one.
                     If myDocument.SolutionFile IsNot Nothing Then

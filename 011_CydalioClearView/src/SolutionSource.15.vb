@@ -48,8 +48,8 @@ Partial Public Class SolutionSource
         ' loaded solution is used.
         source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
 
-        If Not source Is Nothing AndAlso Not source.Solution Is Nothing Then
-            solution = CType(source.Solution, Cydalio.Solutions.Solution)
+        If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
+            solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
         End If
 
         If solution Is Nothing Then
@@ -143,8 +143,8 @@ Partial Public Class SolutionSource
 
         source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
 
-        If Not source Is Nothing AndAlso Not source.Solution Is Nothing Then
-            solution = CType(source.Solution, Cydalio.Solutions.Solution)
+        If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
+            solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
         End If
 
         If solution Is Nothing Then

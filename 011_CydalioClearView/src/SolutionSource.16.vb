@@ -28,8 +28,8 @@ Partial Public Class SolutionSource
 
         Dim Solution As Solution = Nothing
         Dim document As IBaseDocument = CType(Me.FormClient.Document, IBaseDocument)
-        If document IsNot Nothing AndAlso document.Solution IsNot Nothing Then
-            Solution = CType(document.Solution, Solution)
+        If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
+            Solution = CType(document.CurrentSolution, Solution)
         End If
         ' Falls back to the first solution when the active document has none.
         If Solution Is Nothing Then
@@ -90,8 +90,8 @@ Partial Public Class SolutionSource
 
         Dim solution As Solution = Nothing
         Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.FormClient.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
-        If document IsNot Nothing AndAlso document.Solution IsNot Nothing Then
-            solution = CType(document.Solution, Solution)
+        If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
+            solution = CType(document.CurrentSolution, Solution)
         End If
         If solution Is Nothing Then
             solution = Me.Solutions.Items(0)

@@ -41,8 +41,8 @@ Partial Public Class SolutionSource
 
         ' The active document's solution takes priority; the first solution is only the fallback.
         Dim activeDocument As IBaseDocument = Workspace.ActiveDocument
-        If activeDocument IsNot Nothing AndAlso activeDocument.Solution IsNot Nothing Then
-            rootSolution = activeDocument.Solution
+        If activeDocument IsNot Nothing AndAlso activeDocument.CurrentSolution IsNot Nothing Then
+            rootSolution = activeDocument.CurrentSolution
         End If
 
         If rootSolution Is Nothing Then
