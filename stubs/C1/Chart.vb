@@ -955,14 +955,28 @@ Namespace C1.Win.C1Chart
     End Class
 
     Public Class InteractionAction
+        Public Property Enabled As Boolean = True
         Public Property MouseButton As MouseButtons
         Public Property Modifier As Keys
         Public Property Axis As AxisFlagEnum
     End Class
 
+    ''' <summary>The actions by name (Rotate, Scale, Translate, Zoom) or by their position in that order.</summary>
+    Public Class InteractionActions
+        Inherits Dictionary(Of String, InteractionAction)
+        Public Sub New()
+            MyBase.New(StringComparer.OrdinalIgnoreCase)
+        End Sub
+        Default Public Overloads ReadOnly Property Item(index As Integer) As InteractionAction
+            Get
+                Return Values(index)
+            End Get
+        End Property
+    End Class
+
     Public Class Interaction
         Public Property Enabled As Boolean
-        Public ReadOnly Property Actions As New Dictionary(Of String, InteractionAction)(StringComparer.OrdinalIgnoreCase)
+        Public ReadOnly Property Actions As New InteractionActions()
         Public Sub New()
             For Each n In {"Rotate", "Scale", "Translate", "Zoom"}
                 Actions(n) = New InteractionAction()

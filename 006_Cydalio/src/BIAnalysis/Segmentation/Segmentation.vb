@@ -235,6 +235,10 @@ Namespace BIAnalysis.Segmentation
             Initialize()
         End Sub
 
+        Private Sub Initialize()
+            Clear()
+        End Sub
+
         ''' <summary>
         ''' Adds a member only if no member with the same UniqueName is already in the list, and
         ''' always returns the member the list holds for that key. A duplicate returns the existing

@@ -112,8 +112,8 @@ Namespace Win.OLAP
                     .BackColor = Color.Transparent
                     .Border.BorderStyle = CType(1, BorderStyleEnum)
                     .ForeColor = Color.Black
-                    .GradientStyle = GradientStyleEnum.None
-                    .HatchStyle = HatchStyleEnum.None
+                    .GradientStyle = C1.Win.C1Chart.GradientStyleEnum.None
+                    .HatchStyle = C1.Win.C1Chart.HatchStyleEnum.None
                 End With
             
                 ' AutoFit is off, so the view keeps the fixed perspective, rotations and unit X
@@ -142,9 +142,9 @@ Namespace Win.OLAP
             
                 'Axis Settings
                 With Me.ChartArea.AxisX
-                    .AnnoFormat = CType(2, FormatEnum)
+                    .AnnoFormat = CType(2, C1.Win.C1Chart.FormatEnum)
                     .AnnoFormatString = String.Empty
-                    .AnnoMethod = AnnotationMethodEnum.ValueLabels
+                    .AnnoMethod = C1.Win.C1Chart.AnnotationMethodEnum.ValueLabels
                     .AnnoPosition = CType(0, AnnoPositionEnum)
                     .AnnoRotated = True
                     .AutoMajor = True
@@ -155,16 +155,16 @@ Namespace Win.OLAP
                     .MajorGrid.IsOnXZPlane = False
                     .MajorGrid.IsOnYZPlane = False
                     .MajorGrid.Style.Color = Color.Black
-                    .MajorGrid.Style.Pattern = LinePatternEnum.Solid
+                    .MajorGrid.Style.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid
                     .MajorGrid.Style.Thickness = 0.0  'Empty 
                     .Title = String.Empty
                     .Visible = True
                 End With
             
                 With Me.ChartArea.AxisY
-                    .AnnoFormat = CType(2, FormatEnum)
+                    .AnnoFormat = CType(2, C1.Win.C1Chart.FormatEnum)
                     .AnnoFormatString = String.Empty
-                    .AnnoMethod = AnnotationMethodEnum.ValueLabels
+                    .AnnoMethod = C1.Win.C1Chart.AnnotationMethodEnum.ValueLabels
                     .AnnoPosition = CType(0, AnnoPositionEnum)
                     .AnnoRotated = True
                     .AutoMajor = True
@@ -175,16 +175,16 @@ Namespace Win.OLAP
                     .MajorGrid.IsOnXZPlane = False
                     .MajorGrid.IsOnYZPlane = False
                     .MajorGrid.Style.Color = Color.Black
-                    .MajorGrid.Style.Pattern = LinePatternEnum.Solid
+                    .MajorGrid.Style.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid
                     .MajorGrid.Style.Thickness = 0.0  'Empty 
                     .Title = String.Empty
                     .Visible = True
                 End With
             
                 With Me.ChartArea.AxisZ
-                    .AnnoFormat = CType(2, FormatEnum)
+                    .AnnoFormat = CType(2, C1.Win.C1Chart.FormatEnum)
                     .AnnoFormatString = String.Empty
-                    .AnnoMethod = AnnotationMethodEnum.ValueLabels
+                    .AnnoMethod = C1.Win.C1Chart.AnnotationMethodEnum.ValueLabels
                     .AnnoPosition = CType(0, AnnoPositionEnum)
                     .AnnoRotated = True
                     .AutoMajor = True
@@ -195,7 +195,7 @@ Namespace Win.OLAP
                     .MajorGrid.IsOnXZPlane = False
                     .MajorGrid.IsOnYZPlane = False
                     .MajorGrid.Style.Color = Color.Black
-                    .MajorGrid.Style.Pattern = LinePatternEnum.Solid
+                    .MajorGrid.Style.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid
                     .MajorGrid.Style.Thickness = 0.0  'Empty 
                     .Title = String.Empty
                     .Visible = True
@@ -208,8 +208,8 @@ Namespace Win.OLAP
                     .Border.Color = Color.Transparent
                     .Border.Thickness = 0  'Empty 
                     .ForeColor = Color.Black
-                    .GradientStyle = GradientStyleEnum.None
-                    .HatchStyle = HatchStyleEnum.None
+                    .GradientStyle = C1.Win.C1Chart.GradientStyleEnum.None
+                    .HatchStyle = C1.Win.C1Chart.HatchStyleEnum.None
                     .HorizontalAlignment = AlignHorzEnum.Center
                     .ImageAlignment = CType(5, AlignImageEnum)
                     .Opaque = True
@@ -223,12 +223,12 @@ Namespace Win.OLAP
 
                 With ChartStyle
                     .LineStyle.Color = Color.Black
-                    .LineStyle.Pattern = LinePatternEnum.Solid
+                    .LineStyle.Pattern = C1.Win.C1Chart.LinePatternEnum.Solid
                     .LineStyle.Thickness = 1
                     .SymbolStyle.Color = Color.Coral
                     .SymbolStyle.OutlineColor = Color.Transparent
                     .SymbolStyle.OutlineWidth = 1
-                    .SymbolStyle.Shape = CType(1, SymbolShapeEnum)
+                    .SymbolStyle.Shape = CType(1, C1.Win.C1Chart.SymbolShapeEnum)
                     .SymbolStyle.Size = 5
                 End With
 
@@ -250,8 +250,8 @@ Namespace Win.OLAP
                     .Border.Color = Color.Transparent
                     .Border.Thickness = 0  'Empty 
                     .ForeColor = Color.Black
-                    .GradientStyle = GradientStyleEnum.None
-                    .HatchStyle = HatchStyleEnum.None
+                    .GradientStyle = C1.Win.C1Chart.GradientStyleEnum.None
+                    .HatchStyle = C1.Win.C1Chart.HatchStyleEnum.None
                     .HorizontalAlignment = AlignHorzEnum.Center
                     .ImageAlignment = CType(5, AlignImageEnum)
                     .Opaque = True
@@ -303,8 +303,8 @@ Namespace Win.OLAP
                     .Border.Color = Color.Transparent
                     .Border.Thickness = 0  'Empty 
                     .ForeColor = Color.Black
-                    .GradientStyle = GradientStyleEnum.None
-                    .HatchStyle = HatchStyleEnum.None
+                    .GradientStyle = C1.Win.C1Chart.GradientStyleEnum.None
+                    .HatchStyle = C1.Win.C1Chart.HatchStyleEnum.None
                     .HorizontalAlignment = AlignHorzEnum.Center
                     .ImageAlignment = CType(5, AlignImageEnum)
                     .Opaque = True
@@ -315,8 +315,8 @@ Namespace Win.OLAP
             
                 'Legend Settings
                 With Me.Legend
-                    .Compass = CType(2, CompassEnum)
-                    .Orientation = CType(0, LegendOrientationEnum)
+                    .Compass = CType(2, C1.Win.C1Chart.CompassEnum)
+                    .Orientation = CType(0, C1.Win.C1Chart.LegendOrientationEnum)
                     .Text = String.Empty
                     .Type = CType(0, LegendTypeEnum)
                     .Visible = True
@@ -329,8 +329,8 @@ Namespace Win.OLAP
                     .Border.Color = Color.Transparent
                     .Border.Thickness = 0  'Empty 
                     .ForeColor = Color.Black
-                    .GradientStyle = GradientStyleEnum.None
-                    .HatchStyle = HatchStyleEnum.None
+                    .GradientStyle = C1.Win.C1Chart.GradientStyleEnum.None
+                    .HatchStyle = C1.Win.C1Chart.HatchStyleEnum.None
                     .HorizontalAlignment = AlignHorzEnum.Center
                     .ImageAlignment = CType(5, AlignImageEnum)
                     .Opaque = True
