@@ -49,7 +49,7 @@ Partial Public Class AdomdCube
                     myAdomdCaptions(myCaptionIndex) &= MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(myCaptionIndex).Name & "]"
                 Next
                 ReDim myAdomdFilters(0)
-                myAdomdFilters(0) = New AdomdClient.MemberFilter("UniqueName", "[")
+                myAdomdFilters(0) = New AdomdClient.MemberFilter("UniqueName", "]")
                 myAdomdFilters(0).FilterType = AdomdClient.MemberFilterType.EndsWith
                 myAdomdMembers = MyAdomdLevel.GetMembers(0, MyLevel.MemberCount, myAdomdCaptions, myAdomdFilters)
             Else

@@ -69,7 +69,7 @@ Partial Public Class AdomdCube
                 Next
 
                 ReDim AdomdFilters(0)
-                AdomdFilters(0) = New Microsoft.AnalysisServices.AdomdClient.MemberFilter("UniqueName", "[")
+                AdomdFilters(0) = New Microsoft.AnalysisServices.AdomdClient.MemberFilter("UniqueName", "]")
                 AdomdFilters(0).FilterType = Microsoft.AnalysisServices.AdomdClient.MemberFilterType.EndsWith
 
                 'Get the Childmembers
@@ -110,12 +110,11 @@ Partial Public Class AdomdCube
                         'Create current member property.
                         CurrentMemberProperty = New MemberProperty(CurrentMember)
 
-                        ' This key is built from the parent member's unique name, not from the
-                        ' child level's name used in the request above. Only server properties
-                        ' whose UniqueName equals it exactly are attached, e.g. parent
-                        ' "[Product].[All]" and property "Color" give "[Product].[All].[Color]".
+                        ' The key is the child level's name used in the request above. Only server
+                        ' properties whose UniqueName equals it exactly are attached, e.g. level
+                        ' "[Product].[Product]" and property "Color" give "[Product].[Product].[Color]".
                         MemberPropertyUniqueName = ""
-                        MemberPropertyUniqueName &= MyParentMember.UniqueName & "."
+                        MemberPropertyUniqueName &= MyParentMember.Level.Next.UniqueName & "."
                         MemberPropertyUniqueName &= "["
                         MemberPropertyUniqueName &= MyParentMember.Level.Next.LevelProperties(MemberPropertyOrdinal).Name
                         MemberPropertyUniqueName &= "]"

@@ -206,6 +206,7 @@ Partial Public Class AdomdCube : Inherits Connectors.Olap.Cube
                                     ' enumeration order within MyLevelProperties.
                                     MyLevelProperty = New LevelProperty(MyLevel)
 
+                                    MyLevelProperty.Name = MyAdomdProperty.Name
                                     MyLevelProperty.Description = MyAdomdProperty.Description
                                     MyLevelProperty.Caption = MyAdomdProperty.Caption
                                     MyLevelProperty.UniqueName = MyAdomdProperty.UniqueName

@@ -30,4 +30,16 @@ Public Class AdomdConnectorTests
         Assert.Equal({53959.0, 41212.0}, MyCellSet.Cells.Cast(Of Cell).Select(Function(C) CDbl(C.Value)).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub AMembersChildrenComeWithTheirLevelsProperties()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
+
+        Dim MyChildren As Members = MyCube.Members(MyCube.MemberFromUniqueName("[Product].[Product].[Category].&[Bikes]"))
+        Assert.Equal({"Mountain-100", "Road-200"}, MyChildren.Select(Function(M) M.Caption).ToArray())
+        Assert.Equal({"Silver", "Red"}, MyChildren.Select(Function(M) M.CustomMemberProperties.Single(Function(P) P.Name = "Color").Value.ToString()).ToArray())
+    End Sub
+
 End Class
