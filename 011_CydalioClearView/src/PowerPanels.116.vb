@@ -253,6 +253,11 @@ Partial Public Class PowerPanels
         mvarLanguage = LanguageEnum.English
         mvarLicense = LicenseEnum.Trial
 
+        ' The image lists are filled before anything reads them by index.
+        Me.PrepareIcons16()
+        Me.PrepareIcons24()
+        Me.PrepareIcons32()
+
         ' This runs after InitializeComponent because it uses the designer-created pages and image
         ' lists.
         Me.PrepareNavigationPages()

@@ -77,10 +77,10 @@ Partial Public Class PowerPanels
 
         ' Indices 2, 5 and 6 are NewOlapReport32, Cube32 and RSExplorer32. Both new-OLAP-report
         ' buttons share index 2.
-        Me.rbtnNewOlapReport.LargeImage = Me.ImageList32.Images(2)
-        Me.rbtnNewOlapReportStart.LargeImage = Me.ImageList32.Images(2)
+        Me.RBNewReportOlap.LargeImage = Me.ImageList32.Images(2)
+        Me.RBNewReportOlap1.LargeImage = Me.ImageList32.Images(2)
         Me.rbtnCube.LargeImage = Me.ImageList32.Images(5)
-        Me.rbtnReportingServicesExplorer.LargeImage = Me.ImageList32.Images(6)
+        Me.RBReportingServices.LargeImage = Me.ImageList32.Images(6)
 
         ' The five simulation icons take indices 7 to 11 in the order loaded, and no button gets
         ' them here.
@@ -126,8 +126,8 @@ Partial Public Class PowerPanels
 
         ' Indices 12 and 13 are AttachmentExcel32 and AttachmentNative32. AttachmentReportFile32
         ' at 14 is loaded but not assigned here.
-        Me.rbtnAttachmentExcel.LargeImage = Me.ImageList32.Images(12)
-        Me.rbtnAttachmentNative.LargeImage = Me.ImageList32.Images(13)
+        Me.RBSendMailExcel.LargeImage = Me.ImageList32.Images(12)
+        Me.RBSendMailNative.LargeImage = Me.ImageList32.Images(13)
 
         oIconStream = oAss.GetManifestResourceStream("DataBars32.ico")
         Using oIconDataBars32 As New System.Drawing.Icon(oIconStream)
@@ -135,66 +135,66 @@ Partial Public Class PowerPanels
         End Using
         ' From here each assignment uses the index of the icon loaded just before it, from 15 for
         ' DataBars32 through 22 for RemovePanel32.
-        Me.rbtnDataBars.LargeImage = Me.ImageList32.Images(15)
+        Me.RSBDatabars.LargeImage = Me.ImageList32.Images(15)
 
         oIconStream = oAss.GetManifestResourceStream("IconSets32.ico")
         Using oIconIconSets32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconIconSets32, Me.ImageList32)
         End Using
-        Me.rbtnIconSets.LargeImage = Me.ImageList32.Images(16)
+        Me.RBIconSets.LargeImage = Me.ImageList32.Images(16)
 
         oIconStream = oAss.GetManifestResourceStream("Dashboard32.ico")
         Using oIconDashboard32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconDashboard32, Me.ImageList32)
         End Using
         ' The dashboard and new-dashboard buttons share index 17.
-        Me.rbtnDashboard.LargeImage = Me.ImageList32.Images(17)
-        Me.rbtnNewDashboard.LargeImage = Me.ImageList32.Images(17)
+        Me.RBNewSheetDashBoard.LargeImage = Me.ImageList32.Images(17)
+        Me.RSBNewDashboard.LargeImage = Me.ImageList32.Images(17)
 
         oIconStream = oAss.GetManifestResourceStream("AddGroup32.ico")
         Using oIconAddGroup32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconAddGroup32, Me.ImageList32)
         End Using
-        Me.rbtnAddGroup.LargeImage = Me.ImageList32.Images(18)
+        Me.RBWindowNewGroup.LargeImage = Me.ImageList32.Images(18)
 
         oIconStream = oAss.GetManifestResourceStream("AddPanel32.ico")
         Using oIconAddPanel32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconAddPanel32, Me.ImageList32)
         End Using
-        Me.rbtnAddPanel.LargeImage = Me.ImageList32.Images(19)
+        Me.RBWindowNewPanel.LargeImage = Me.ImageList32.Images(19)
 
         oIconStream = oAss.GetManifestResourceStream("ChangeOrientation32.ico")
         Using oIconChangeOrientation As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconChangeOrientation, Me.ImageList32)
         End Using
-        Me.rbtnChangeOrientation.LargeImage = Me.ImageList32.Images(20)
+        Me.RBWindowChangeOrientation.LargeImage = Me.ImageList32.Images(20)
 
         oIconStream = oAss.GetManifestResourceStream("RemoveGroup32.ico")
         Using oIconRemoveGroup32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconRemoveGroup32, Me.ImageList32)
         End Using
-        Me.rbtnRemoveGroup.LargeImage = Me.ImageList32.Images(21)
+        Me.RBWindowRemoveGroup.LargeImage = Me.ImageList32.Images(21)
 
         oIconStream = oAss.GetManifestResourceStream("RemovePanel32.ico")
         Using oIconRemovePanel32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconRemovePanel32, Me.ImageList32)
         End Using
-        Me.rbtnRemovePanel.LargeImage = Me.ImageList32.Images(22)
+        Me.RBWindowRemovePanel.LargeImage = Me.ImageList32.Images(22)
 
         oIconStream = oAss.GetManifestResourceStream("Solution32.ico")
         Using oIconSolution32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconSolution32, Me.ImageList32)
         End Using
         ' Solution32 sits at index 23 and serves both buttons.
-        Me.rbtnSolution.LargeImage = Me.ImageList32.Images(23)
-        Me.rbtnOpenSolution.LargeImage = Me.ImageList32.Images(23)
+        Me.RBSolutions.LargeImage = Me.ImageList32.Images(23)
+        Me.RBOpenSolution.LargeImage = Me.ImageList32.Images(23)
 
         ' Solutions32 occupies index 24.
         oIconStream = oAss.GetManifestResourceStream("Solutions32.ico")
         Using oIconSolutions32 As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconSolutions32, Me.ImageList32)
         End Using
-        Me.rbtnNewSolution.LargeImage = Me.ImageList32.Images(23)
+        Me.RBNewSolution.LargeImage = Me.ImageList32.Images(23)
 
         oIconStream = oAss.GetManifestResourceStream("RepositoryServer32.ico")
         Using oIconRepositoryServer32 As New System.Drawing.Icon(oIconStream)
@@ -218,14 +218,14 @@ Partial Public Class PowerPanels
 
         ' Indices 25 to 28 are RepositoryServer32, SaveAsExcel32, SaveAsPowerPanels32 and
         ' SaveAsMSReport32, loaded in that order above. The two repository buttons share 25.
-        Me.rbtnRepositoryServer.LargeImage = Me.ImageList32.Images(25)
-        Me.rbtnConnectRepository.LargeImage = Me.ImageList32.Images(25)
-        Me.rbtnSaveAsExcel.LargeImage = Me.ImageList32.Images(26)
-        Me.rbtnSaveAsPowerPanels.LargeImage = Me.ImageList32.Images(27)
-        Me.rbtnSaveAsMSReport.LargeImage = Me.ImageList32.Images(28)
+        Me.RBPowerPanelsRepository.LargeImage = Me.ImageList32.Images(25)
+        Me.RBRepositoryConnect.LargeImage = Me.ImageList32.Images(25)
+        Me.RBSaveAsExcel.LargeImage = Me.ImageList32.Images(26)
+        Me.RBSaveAsPowerPanels.LargeImage = Me.ImageList32.Images(27)
+        Me.RBSaveAsMSReport.LargeImage = Me.ImageList32.Images(28)
         ' The button is hidden, but its icon is still loaded and assigned. Index 28 therefore
         ' stays taken and the entries after it keep their positions.
-        Me.rbtnSaveAsMSReport.Visible = False
+        Me.RBSaveAsMSReport.Visible = False
 
         ' PivotChart takes index 29 and is not assigned here. Its load is what keeps Chart3D at
         ' 30.
@@ -332,19 +332,19 @@ Partial Public Class PowerPanels
 
         ' Index 45, DimensionExplorer, is not given to a button here. It must stay loaded to keep
         ' CubeExplorer32 and FilterExplorer32 at 46 and 47.
-        Me.rbtnFirst.LargeImage = Me.ImageList32.Images(41)
-        Me.rbtnPrevious.LargeImage = Me.ImageList32.Images(42)
-        Me.rbtnNext.LargeImage = Me.ImageList32.Images(43)
-        Me.rbtnLast.LargeImage = Me.ImageList32.Images(44)
-        Me.rbtnCubeExplorer.LargeImage = Me.ImageList32.Images(46)
-        Me.rbtnFilterExplorer.LargeImage = Me.ImageList32.Images(47)
+        Me.RBHistoryFirst.LargeImage = Me.ImageList32.Images(41)
+        Me.RBHistoryPrevious.LargeImage = Me.ImageList32.Images(42)
+        Me.RBHistoryNext.LargeImage = Me.ImageList32.Images(43)
+        Me.RBHistoryLast.LargeImage = Me.ImageList32.Images(44)
+        Me.RSBCubeExplorer.LargeImage = Me.ImageList32.Images(46)
+        Me.RSBFilterExplorer.LargeImage = Me.ImageList32.Images(47)
 
         ' These three entries are not read from resources. They add the images the three explorer
         ' buttons already carry, at indices 48, 49 and 50, so those buttons need their images
         ' before this method runs.
         Me.ImageList32.Images.Add(Me.rbtnConditionalExplorer.LargeImage)
         Me.ImageList32.Images.Add(Me.rbtnSegmentationExplorer.LargeImage)
-        Me.ImageList32.Images.Add(Me.rbtnDistributionExplorer.LargeImage)
+        Me.ImageList32.Images.Add(Me.RBDistributionExplorer.LargeImage)
 
         ' Cube Explorer:
         oIconStream = oAss.GetManifestResourceStream("DimensionAttribute32Black.ico")
@@ -390,7 +390,7 @@ Partial Public Class PowerPanels
             AddIcon(oIconSegmentation32, Me.ImageList32)
         End Using
         ' Segmentation32 is index 58, the icon loaded just above.
-        Me.rbtnSegmentation.LargeImage = Me.ImageList32.Images(58)
+        Me.RBNewAnalysisSegmentation.LargeImage = Me.ImageList32.Images(58)
 
         ' Distribution32 is 59. Potrait, Landscape and PaperSize follow at 60 to 62, and RowData32
         ' and ColumnData32 at 63 and 64. None of them is assigned here.
@@ -429,7 +429,7 @@ Partial Public Class PowerPanels
             AddIcon(oIconChangeDataSource32, Me.ImageList32)
         End Using
         ' ChangeDataSource.ico is index 65.
-        Me.rbtnChangeDataSource.LargeImage = Me.ImageList32.Images(65)
+        Me.RBChangeDataSource.LargeImage = Me.ImageList32.Images(65)
 
         ' KPI32 is index 66 and is not assigned here.
         oIconStream = oAss.GetManifestResourceStream("KPI32.ico")
