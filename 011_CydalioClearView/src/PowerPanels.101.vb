@@ -75,15 +75,15 @@ Partial Public Class PowerPanels
         Me.RBSegAnalysisInDashboardDefault.Text = ""
         ' Images 8, 9 and 10 are taken by position, so ImageList must hold at least 11 images in
         ' this order.
-        Me.RBSegAnalysisInDashboardDefault.SmallImage = Me.ImageList.Images(8)
+        Me.RBSegAnalysisInDashboardDefault.SmallImage = Me.ImageList16.Images(8)
 
         RBSegAnalysisInDashboardMembers.Name = "RBSEGConnectToDashboardMembers"
         Me.RBSegAnalysisInDashboardMembers.Text = ""
-        Me.RBSegAnalysisInDashboardMembers.SmallImage = Me.ImageList.Images(9)
+        Me.RBSegAnalysisInDashboardMembers.SmallImage = Me.ImageList16.Images(9)
 
         RBSegAnalysisInDashboardContribution.Name = "RBSEGConnectToDashboardContribution"
         Me.RBSegAnalysisInDashboardContribution.Text = ""
-        Me.RBSegAnalysisInDashboardContribution.SmallImage = Me.ImageList.Images(10)
+        Me.RBSegAnalysisInDashboardContribution.SmallImage = Me.ImageList16.Images(10)
 
         ' All three buttons share one handler, which receives the clicked button as sender; the
         ' Name set above is what sets each apart.

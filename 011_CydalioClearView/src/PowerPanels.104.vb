@@ -187,41 +187,41 @@ Partial Public Class PowerPanels
                     ' 141 and 142.
                     Select Case myItem
                         Case 0
-                            RTBIconDown.SmallImage = ImageList.Images(141)
-                            RTBIconFlat.SmallImage = ImageList.Images(142)
-                            RTBIconUp.SmallImage = ImageList.Images(140)
+                            RTBIconDown.SmallImage = ImageList16.Images(141)
+                            RTBIconFlat.SmallImage = ImageList16.Images(142)
+                            RTBIconUp.SmallImage = ImageList16.Images(140)
                         Case 1
-                            RTBIconDown.SmallImage = ImageList.Images(144)
-                            RTBIconFlat.SmallImage = ImageList.Images(145)
-                            RTBIconUp.SmallImage = ImageList.Images(143)
+                            RTBIconDown.SmallImage = ImageList16.Images(144)
+                            RTBIconFlat.SmallImage = ImageList16.Images(145)
+                            RTBIconUp.SmallImage = ImageList16.Images(143)
                         Case 2
-                            RTBIconDown.SmallImage = ImageList.Images(132)
-                            RTBIconFlat.SmallImage = ImageList.Images(133)
-                            RTBIconUp.SmallImage = ImageList.Images(131)
+                            RTBIconDown.SmallImage = ImageList16.Images(132)
+                            RTBIconFlat.SmallImage = ImageList16.Images(133)
+                            RTBIconUp.SmallImage = ImageList16.Images(131)
                         Case 3
-                            RTBIconDown.SmallImage = ImageList.Images(135)
-                            RTBIconFlat.SmallImage = ImageList.Images(136)
-                            RTBIconUp.SmallImage = ImageList.Images(134)
+                            RTBIconDown.SmallImage = ImageList16.Images(135)
+                            RTBIconFlat.SmallImage = ImageList16.Images(136)
+                            RTBIconUp.SmallImage = ImageList16.Images(134)
                         Case 4
-                            RTBIconDown.SmallImage = ImageList.Images(129)
-                            RTBIconFlat.SmallImage = ImageList.Images(130)
-                            RTBIconUp.SmallImage = ImageList.Images(128)
+                            RTBIconDown.SmallImage = ImageList16.Images(129)
+                            RTBIconFlat.SmallImage = ImageList16.Images(130)
+                            RTBIconUp.SmallImage = ImageList16.Images(128)
                         Case 5
-                            RTBIconDown.SmallImage = ImageList.Images(123)
-                            RTBIconFlat.SmallImage = ImageList.Images(124)
-                            RTBIconUp.SmallImage = ImageList.Images(122)
+                            RTBIconDown.SmallImage = ImageList16.Images(123)
+                            RTBIconFlat.SmallImage = ImageList16.Images(124)
+                            RTBIconUp.SmallImage = ImageList16.Images(122)
                         Case 6
-                            RTBIconDown.SmallImage = ImageList.Images(138)
-                            RTBIconFlat.SmallImage = ImageList.Images(139)
-                            RTBIconUp.SmallImage = ImageList.Images(137)
+                            RTBIconDown.SmallImage = ImageList16.Images(138)
+                            RTBIconFlat.SmallImage = ImageList16.Images(139)
+                            RTBIconUp.SmallImage = ImageList16.Images(137)
                         Case 7
-                            RTBIconDown.SmallImage = ImageList.Images(126)
-                            RTBIconFlat.SmallImage = ImageList.Images(127)
-                            RTBIconUp.SmallImage = ImageList.Images(125)
+                            RTBIconDown.SmallImage = ImageList16.Images(126)
+                            RTBIconFlat.SmallImage = ImageList16.Images(127)
+                            RTBIconUp.SmallImage = ImageList16.Images(125)
                         Case 8
-                            RTBIconDown.SmallImage = ImageList.Images(147)
-                            RTBIconFlat.SmallImage = ImageList.Images(148)
-                            RTBIconUp.SmallImage = ImageList.Images(146)
+                            RTBIconDown.SmallImage = ImageList16.Images(147)
+                            RTBIconFlat.SmallImage = ImageList16.Images(148)
+                            RTBIconUp.SmallImage = ImageList16.Images(146)
                     End Select
                     ' The set is stored on the pivot table even when its value matched no case
                     ' above. In that case the buttons keep their previous images.

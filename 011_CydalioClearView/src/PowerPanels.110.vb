@@ -241,16 +241,16 @@ Partial Public Class PowerPanels
 
             ' Table Style N takes image 30 + N, so Style 1 uses image 31 and Style 10 uses
             ' image 40. ImageList must hold at least 41 images, or the indexer throws.
-            RGT_TableStyle1.LargeImage = ImageList.Images(31)
-            RGT_TableStyle2.LargeImage = ImageList.Images(32)
-            RGT_TableStyle3.LargeImage = ImageList.Images(33)
-            RGT_TableStyle4.LargeImage = ImageList.Images(34)
-            RGT_TableStyle5.LargeImage = ImageList.Images(35)
-            RGT_TableStyle6.LargeImage = ImageList.Images(36)
-            RGT_TableStyle7.LargeImage = ImageList.Images(37)
-            RGT_TableStyle8.LargeImage = ImageList.Images(38)
-            RGT_TableStyle9.LargeImage = ImageList.Images(39)
-            RGT_TableStyle10.LargeImage = ImageList.Images(40)
+            RGT_TableStyle1.LargeImage = ImageList32.Images(31)
+            RGT_TableStyle2.LargeImage = ImageList32.Images(32)
+            RGT_TableStyle3.LargeImage = ImageList32.Images(33)
+            RGT_TableStyle4.LargeImage = ImageList32.Images(34)
+            RGT_TableStyle5.LargeImage = ImageList32.Images(35)
+            RGT_TableStyle6.LargeImage = ImageList32.Images(36)
+            RGT_TableStyle7.LargeImage = ImageList32.Images(37)
+            RGT_TableStyle8.LargeImage = ImageList32.Images(38)
+            RGT_TableStyle9.LargeImage = ImageList32.Images(39)
+            RGT_TableStyle10.LargeImage = ImageList32.Images(40)
 
             AddHandler RGT_TableStyle1.Click, New System.EventHandler(AddressOf OnRGTTableStyle)
             AddHandler RGT_TableStyle2.Click, New System.EventHandler(AddressOf OnRGTTableStyle)

@@ -48,11 +48,11 @@ Partial Public Class PowerPanels
 
         ' The image is assigned only while none is set, so later refreshes keep it.
         If Me.DocumentLabel.SmallImage Is Nothing Then
-            Me.DocumentLabel.SmallImage = Me.ImageList.Images(23)
+            Me.DocumentLabel.SmallImage = Me.ImageList16.Images(23)
         End If
 
         If Me.SBPanelCube.SmallImage Is Nothing Then
-            Me.SBPanelCube.SmallImage = Me.ImageList.Images(34)
+            Me.SBPanelCube.SmallImage = Me.ImageList16.Images(34)
         End If
 
         Me.ServerCaptionLabel.Text = My.Resources.ServerCaption + ": "

@@ -102,14 +102,14 @@ Partial Public Class PowerPanels
                     ' Tooltip content refers to these images by key. Each index is a position
                     ' in Me.ImageList, so reordering that list changes which image a key
                     ' shows.
-                    .Images.Add("Repository", Me.ImageList.Images(23))
-                    .Images.Add("FolderClosed", Me.ImageList.Images(9))
-                    .Images.Add("CubeFile", Me.ImageList.Images(36))
-                    .Images.Add("DataSource", Me.ImageList.Images(6))
-                    .Images.Add("Member", Me.ImageList.Images(82))
-                    .Images.Add("Measure", Me.ImageList.Images(77))
-                    .Images.Add("MemberDefinition", Me.ImageList.Images(85))
-                    .Images.Add("Properties", Me.ImageList.Images(18))
+                    .Images.Add("Repository", Me.ImageList16.Images(23))
+                    .Images.Add("FolderClosed", Me.ImageList16.Images(9))
+                    .Images.Add("CubeFile", Me.ImageList16.Images(36))
+                    .Images.Add("DataSource", Me.ImageList16.Images(6))
+                    .Images.Add("Member", Me.ImageList16.Images(82))
+                    .Images.Add("Measure", Me.ImageList16.Images(77))
+                    .Images.Add("MemberDefinition", Me.ImageList16.Images(85))
+                    .Images.Add("Properties", Me.ImageList16.Images(18))
                 End With
             End If
             Return mvarC1SuperTooltip

@@ -176,7 +176,7 @@ Partial Public Class PowerPanels
         ' The Edit and Remove handlers find their measure through the Tag.
         MyMenu.Tag = MyPivotMeasure
         MyMenu.Text = MyLabelRibbonLabel
-        MyMenu.SmallImage = Me.ImageList.Images(77)
+        MyMenu.SmallImage = Me.ImageList16.Images(77)
 
         MyEditRibbonButton = New C1.Win.C1Ribbon.RibbonButton(My.Resources.Edit)
         MyEditRibbonButton.Tag = MyPivotMeasure
@@ -186,7 +186,7 @@ Partial Public Class PowerPanels
         MyMenu.Items.Add(MyEditRibbonButton)
 
         MyRemoveRibbonButton = New C1.Win.C1Ribbon.RibbonButton(My.Resources.Remove)
-        MyRemoveRibbonButton.SmallImage = Me.ImageList.Images(7)
+        MyRemoveRibbonButton.SmallImage = Me.ImageList16.Images(7)
         MyRemoveRibbonButton.Tag = MyPivotMeasure
 
         AddHandler MyRemoveRibbonButton.Click, AddressOf OnRemoveDistribution

@@ -121,7 +121,7 @@ Partial Public Class PowerPanels
 
                 MyRibbonMenu = New RibbonMenu
                 MyRibbonMenu.Text = MyName
-                MyRibbonMenu.SmallImage = ImageList.Images(77)
+                MyRibbonMenu.SmallImage = ImageList16.Images(77)
 
                 MyRibbonButton = New RibbonButton(My.Resources.Edit)
                 MyRibbonButton.Tag = MyMeasure
@@ -129,7 +129,7 @@ Partial Public Class PowerPanels
                 MyRibbonMenu.Items.Add(MyRibbonButton)
 
                 MyLabel = New RibbonButton(My.Resources.Remove)
-                MyLabel.SmallImage = ImageList.Images(7)
+                MyLabel.SmallImage = ImageList16.Images(7)
                 MyLabel.Tag = MyMeasure
                 AddHandler MyLabel.Click, AddressOf OnRemoveDistribution
                 MyRibbonMenu.Items.Add(MyLabel)

@@ -20,7 +20,7 @@ Partial Public Class PowerPanels
 
         ' Images(54) needs the image list to hold at least 55 images; a shorter list throws when
         ' this line runs.
-        Me.RMConditional.SmallImage = Me.ImageList.Images(54)
+        Me.RMConditional.SmallImage = Me.ImageList16.Images(54)
 
         'RBCC
         Me.RLExceptionTop = New C1.Win.C1Ribbon.RibbonLabel

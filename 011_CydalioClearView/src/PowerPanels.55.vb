@@ -284,7 +284,7 @@ Partial Public Class PowerPanels
                     For Each measure In measures
                         measureMenu = New ToolStripMenuItem(measure.Caption)
                         ' The per-measure items in the 2D and 3D menus use the same image index.
-                        measureMenu.Image = Me.ImageList.Images(77)
+                        measureMenu.Image = Me.ImageList16.Images(77)
 
                         measureGraph = New PivotGraphQuery
                         measureGraph.Caption = measure.Caption
@@ -326,7 +326,7 @@ Partial Public Class PowerPanels
                     'add a 3D graph menu for each measure
                     For Each measure3D In measures
                         measureMenu3D = New ToolStripMenuItem(measure3D.Caption)
-                        measureMenu3D.Image = Me.ImageList.Images(77)
+                        measureMenu3D.Image = Me.ImageList16.Images(77)
 
                         measureGraph3D = New PivotGraph3DQuery
                         measureGraph3D.Caption = measure3D.Caption

@@ -101,7 +101,7 @@ Partial Public Class PowerPanels
         For Each PivotGraphMeasure In PivotGraphMeasures
 
             GraphMenu = New RibbonButton(CType(PivotGraphMeasure, PivotMeasure).Caption)
-            GraphMenu.SmallImage = Me.ImageList.Images(77)
+            GraphMenu.SmallImage = Me.ImageList16.Images(77)
 
             GraphMenuQuery = New PivotGraphQuery
             GraphMenuQuery.Caption = PivotGraphMeasure.Caption
@@ -204,7 +204,7 @@ Partial Public Class PowerPanels
         For Each PivotGraphMeasure In PivotGraphMeasures
 
             GraphMenu = New RibbonButton(PivotGraphMeasure.Caption)
-            GraphMenu.SmallImage = Me.ImageList.Images(77)
+            GraphMenu.SmallImage = Me.ImageList16.Images(77)
 
             GraphMenuQuery = New PivotGraph3DQuery
             GraphMenuQuery.Caption = PivotGraphMeasure.Caption

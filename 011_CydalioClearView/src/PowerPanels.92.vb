@@ -151,7 +151,7 @@ Partial Public Class PowerPanels
                 Dim RBSegMenu As New RibbonMenu
                 RBSegMenu.Tag = MyMeasure
                 RBSegMenu.Text = sTitle
-                RBSegMenu.SmallImage = ImageList.Images(77)
+                RBSegMenu.SmallImage = ImageList16.Images(77)
 
                 Dim RBRemoveEditSegmentation As New RibbonButton(My.Resources.RemoveEditAllSegmentation)
                 RBRemoveEditSegmentation.Tag = MyMeasure
@@ -161,7 +161,7 @@ Partial Public Class PowerPanels
                 RBSegMenu.Items.Add(RBRemoveEditSegmentation)
 
                 Dim RBRemoveSegmentation As New RibbonButton(My.Resources.RemoveAllSegmentation)
-                RBRemoveSegmentation.SmallImage = ImageList.Images(7)
+                RBRemoveSegmentation.SmallImage = ImageList16.Images(7)
                 RBRemoveSegmentation.Tag = MyMeasure
                 AddHandler RBRemoveSegmentation.Click, AddressOf OnRemoveSelectedSegmentation
                 RBSegMenu.Items.Add(RBRemoveSegmentation)
@@ -214,7 +214,7 @@ Partial Public Class PowerPanels
                 Dim RBSegMenu As New RibbonMenu
                 RBSegMenu.Tag = SelectedMeasure
                 RBSegMenu.Text = sTitle
-                RBSegMenu.SmallImage = ImageList.Images(77)
+                RBSegMenu.SmallImage = ImageList16.Images(77)
 
                 Dim RBRemoveEditSegmentation As New RibbonButton(My.Resources.RemoveEditAllSegmentation)
                 RBRemoveEditSegmentation.Tag = SelectedMeasure
@@ -222,7 +222,7 @@ Partial Public Class PowerPanels
                 RBSegMenu.Items.Add(RBRemoveEditSegmentation)
 
                 Dim RBRemoveSegmentation As New RibbonButton(My.Resources.RemoveAllSegmentation)
-                RBRemoveSegmentation.SmallImage = ImageList.Images(7)
+                RBRemoveSegmentation.SmallImage = ImageList16.Images(7)
                 RBRemoveSegmentation.Tag = SelectedMeasure
                 AddHandler RBRemoveSegmentation.Click, AddressOf OnRemoveSelectedSegmentation
                 RBSegMenu.Items.Add(RBRemoveSegmentation)

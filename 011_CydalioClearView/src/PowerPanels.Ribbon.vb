@@ -225,12 +225,12 @@ Partial Public Class PowerPanels
 			Next
 			' Simple Snapshot Foreground color
 			RCBSimpleForeColor = New RibbonColorPicker
-			RCBSimpleForeColor.SmallImage = ImageList.Images(31)
+			RCBSimpleForeColor.SmallImage = ImageList16.Images(31)
 			RCBSimpleForeColor.Name = "RCBSimpleForeColor"
 			RCBSimpleForeColor.ToolTip = GetForeColorToolTip()
 			' Outer background of simple snapshot pane
 			RCBSimpleBackColor = New RibbonColorPicker
-			RCBSimpleBackColor.SmallImage = ImageList.Images(32)
+			RCBSimpleBackColor.SmallImage = ImageList16.Images(32)
 			RCBSimpleBackColor.Name = "RCBSimpleBackColor"
 			RCBSimpleBackColor.ToolTip = GetBackColorToolTip()
 			RTBSimpleColors = New RibbonToolBar
@@ -434,41 +434,41 @@ Partial Public Class PowerPanels
 					' down, flat. For Cylinder that is 140 up, 141 down and 142 flat. A new
 					' set must follow the same order or its status buttons show the wrong
 					' arrows.
-					RTBIconDown.SmallImage = ImageList.Images(141)
-					RTBIconFlat.SmallImage = ImageList.Images(142)
-					RTBIconUp.SmallImage = ImageList.Images(140)
+					RTBIconDown.SmallImage = ImageList16.Images(141)
+					RTBIconFlat.SmallImage = ImageList16.Images(142)
+					RTBIconUp.SmallImage = ImageList16.Images(140)
 				Case SnapshotSimpleIcons.Face
-					RTBIconDown.SmallImage = ImageList.Images(144)
-					RTBIconFlat.SmallImage = ImageList.Images(145)
-					RTBIconUp.SmallImage = ImageList.Images(143)
+					RTBIconDown.SmallImage = ImageList16.Images(144)
+					RTBIconFlat.SmallImage = ImageList16.Images(145)
+					RTBIconUp.SmallImage = ImageList16.Images(143)
 				Case SnapshotSimpleIcons.Guage
-					RTBIconDown.SmallImage = ImageList.Images(132)
-					RTBIconFlat.SmallImage = ImageList.Images(133)
-					RTBIconUp.SmallImage = ImageList.Images(131)
+					RTBIconDown.SmallImage = ImageList16.Images(132)
+					RTBIconFlat.SmallImage = ImageList16.Images(133)
+					RTBIconUp.SmallImage = ImageList16.Images(131)
 				Case SnapshotSimpleIcons.ReverseGuage
-					RTBIconDown.SmallImage = ImageList.Images(135)
-					RTBIconFlat.SmallImage = ImageList.Images(136)
-					RTBIconUp.SmallImage = ImageList.Images(134)
+					RTBIconDown.SmallImage = ImageList16.Images(135)
+					RTBIconFlat.SmallImage = ImageList16.Images(136)
+					RTBIconUp.SmallImage = ImageList16.Images(134)
 				Case SnapshotSimpleIcons.RoadSign
-					RTBIconDown.SmallImage = ImageList.Images(129)
-					RTBIconFlat.SmallImage = ImageList.Images(130)
-					RTBIconUp.SmallImage = ImageList.Images(128)
+					RTBIconDown.SmallImage = ImageList16.Images(129)
+					RTBIconFlat.SmallImage = ImageList16.Images(130)
+					RTBIconUp.SmallImage = ImageList16.Images(128)
 				Case SnapshotSimpleIcons.Shape
-					RTBIconDown.SmallImage = ImageList.Images(123)
-					RTBIconFlat.SmallImage = ImageList.Images(124)
-					RTBIconUp.SmallImage = ImageList.Images(122)
+					RTBIconDown.SmallImage = ImageList16.Images(123)
+					RTBIconFlat.SmallImage = ImageList16.Images(124)
+					RTBIconUp.SmallImage = ImageList16.Images(122)
 				Case SnapshotSimpleIcons.Thermometer
-					RTBIconDown.SmallImage = ImageList.Images(138)
-					RTBIconFlat.SmallImage = ImageList.Images(139)
-					RTBIconUp.SmallImage = ImageList.Images(137)
+					RTBIconDown.SmallImage = ImageList16.Images(138)
+					RTBIconFlat.SmallImage = ImageList16.Images(139)
+					RTBIconUp.SmallImage = ImageList16.Images(137)
 				Case SnapshotSimpleIcons.TrafficLight
-					RTBIconDown.SmallImage = ImageList.Images(126)
-					RTBIconFlat.SmallImage = ImageList.Images(127)
-					RTBIconUp.SmallImage = ImageList.Images(125)
+					RTBIconDown.SmallImage = ImageList16.Images(126)
+					RTBIconFlat.SmallImage = ImageList16.Images(127)
+					RTBIconUp.SmallImage = ImageList16.Images(125)
 				Case SnapshotSimpleIcons.Variance
-					RTBIconDown.SmallImage = ImageList.Images(147)
-					RTBIconFlat.SmallImage = ImageList.Images(148)
-					RTBIconUp.SmallImage = ImageList.Images(146)
+					RTBIconDown.SmallImage = ImageList16.Images(147)
+					RTBIconFlat.SmallImage = ImageList16.Images(148)
+					RTBIconUp.SmallImage = ImageList16.Images(146)
 			End Select
 			If Me.PivotTable IsNot Nothing Then
 				Me.PivotTable.RefreshSnapshot()

@@ -17,7 +17,7 @@ Namespace Global.Cydalio.ClearView
             Dim btnMain As RibbonSplitButton
             btnMain = New RibbonSplitButton
             btnMain.Text = "Function:"
-            btnMain.SmallImage = Me.ImageList.Images(56)
+            btnMain.SmallImage = Me.ImageList16.Images(56)
             Dim btnCreate As New CVRibbonButton
             Dim menuCreate As New RibbonMenu
             Dim menuSetCol As New RibbonMenu
@@ -79,7 +79,7 @@ Namespace Global.Cydalio.ClearView
             Dim btnMain As RibbonSplitButton
             btnMain = New RibbonSplitButton
             btnMain.Text = "Function:"
-            btnMain.SmallImage = Me.ImageList.Images(55)
+            btnMain.SmallImage = Me.ImageList16.Images(55)
             Dim btnCreate As New CVRibbonButton
             Dim menuCreate As New RibbonMenu
             Dim menuSetCol As New RibbonMenu
