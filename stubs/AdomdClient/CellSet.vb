@@ -41,6 +41,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
+        ''' <summary>The month (1 to 12) the cube's fiscal year starts in: the cube file's time
+        ''' dimension follows the calendar year.</summary>
+        Public ReadOnly Property FiscalMonth As Integer
+            Get
+                Return 1
+            End Get
+        End Property
+
         Default Public ReadOnly Property Item(index As Integer) As Cell
             Get
                 Return mCells(index)
