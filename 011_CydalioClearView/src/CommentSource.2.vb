@@ -63,9 +63,9 @@ Partial Public Class CommentSource
         ' Any failure in this block, such as a missing resource or image index, is swallowed.
         ' Every icon and menu item after the failing step is then left unset.
         Try
-            rBCut.Image = Me.Caller.ImageList.Images(11)
-            rBCopy.Image = Me.Caller.ImageList.Images(12)
-            rBPaste.Image = Me.Caller.ImageList.Images(24)
+            rBCut.Image = Me.Caller.ImageList16.Images(11)
+            rBCopy.Image = Me.Caller.ImageList16.Images(12)
+            rBPaste.Image = Me.Caller.ImageList16.Images(24)
 
             ResourceAssembly = Reflection.Assembly.GetExecutingAssembly()
 
@@ -125,11 +125,11 @@ Partial Public Class CommentSource
             Me.MenuSelectAll = New System.Windows.Forms.ToolStripMenuItem("Select all")
             Me.MenuBackColor = New System.Windows.Forms.ToolStripMenuItem("Back color...")
 
-            Me.MenuUndo.Image = Me.Caller.ImageList.Images(28)
-            Me.MenuRedo.Image = Me.Caller.ImageList.Images(19)
-            Me.MenuCut.Image = Me.Caller.ImageList.Images(5)
-            Me.MenuCopy.Image = Me.Caller.ImageList.Images(4)
-            Me.MenuPaste.Image = Me.Caller.ImageList.Images(14)
+            Me.MenuUndo.Image = Me.Caller.ImageList16.Images(28)
+            Me.MenuRedo.Image = Me.Caller.ImageList16.Images(19)
+            Me.MenuCut.Image = Me.Caller.ImageList16.Images(5)
+            Me.MenuCopy.Image = Me.Caller.ImageList16.Images(4)
+            Me.MenuPaste.Image = Me.Caller.ImageList16.Images(14)
 
             Me.cMSComments.Items.Add(Me.MenuUndo)
             Me.cMSComments.Items.Add(Me.MenuRedo)

@@ -206,7 +206,7 @@ Partial Public Class DialogDesignRankAnalysis
                     DecendantsMenu = New System.Windows.Forms.ToolStripMenuItem("Descendants")
                 End If
 
-                MyMenuItem = New System.Windows.Forms.ToolStripMenuItem(MyLevl.GetMdxMember, Caller.SmallImageList.Images(CInt(MyLevl.LevelType)), AddressOf OnMenuAddToRow)
+                MyMenuItem = New System.Windows.Forms.ToolStripMenuItem(MyLevl.GetMdxMember, Caller.ImageList16.Images(CInt(MyLevl.LevelType)), AddressOf OnMenuAddToRow)
                 MyCV = New CVMember(MyMember, MemberOption.Descendants)
                 MyCV.Level = MyLevl
                 MyMenuItem.Tag = MyCV
@@ -235,7 +235,7 @@ Partial Public Class DialogDesignRankAnalysis
 
                 MyMenu.DropDownItems.Add(New System.Windows.Forms.ToolStripSeparator)
 
-                MyMenuItem = New System.Windows.Forms.ToolStripMenuItem("Select...", Caller.SmallImageList.Images(8), AddressOf OnMenuAddToRow)
+                MyMenuItem = New System.Windows.Forms.ToolStripMenuItem("Select...", Caller.ImageList16.Images(8), AddressOf OnMenuAddToRow)
                 MyMenuItem.Tag = New CVMember(MyMember, MemberOption.Select)
                 MyMenu.DropDownItems.Add(MyMenuItem)
             End If
@@ -255,7 +255,7 @@ Partial Public Class DialogDesignRankAnalysis
         Try
             MyMenu.DropDownItems.Clear()
 
-            MyMenuItem = New System.Windows.Forms.ToolStripMenuItem(MyLevel.GetMdxMember, Caller.SmallImageList.Images(CInt(MyLevel.LevelType)), AddressOf OnMenuAddToRow)
+            MyMenuItem = New System.Windows.Forms.ToolStripMenuItem(MyLevel.GetMdxMember, Caller.ImageList16.Images(CInt(MyLevel.LevelType)), AddressOf OnMenuAddToRow)
             ' The direct entry carries the Level itself, while Select below wraps it in a
             ' ParserLevel, so AddItem receives two different payload types.
             MyMenuItem.Tag = MyLevel
@@ -270,7 +270,7 @@ Partial Public Class DialogDesignRankAnalysis
 
             MyMenu.DropDownItems.Add(New System.Windows.Forms.ToolStripSeparator)
 
-            MyMenuItem = New System.Windows.Forms.ToolStripMenuItem("Select...", Caller.SmallImageList.Images(8), AddressOf OnMenuAddToRow)
+            MyMenuItem = New System.Windows.Forms.ToolStripMenuItem("Select...", Caller.ImageList16.Images(8), AddressOf OnMenuAddToRow)
             MyMenuItem.Tag = New ParserLevel(MyLevel)
             MyMenu.DropDownItems.Add(MyMenuItem)
 

@@ -13,9 +13,9 @@ Partial Public Class DialogLinkedParameters
         ' Add any initialization after the InitializeComponent() call.
         mvarCaller = MyCaller
         ' MyCaller must not be Nothing, because its images and repository are read from here on.
-        tvParameters.ImageList = mvarCaller.SmallImages
+        tvParameters.ImageList = mvarCaller.ImageList16
         tvParameters.Parent = SPAvailable
-        lvDependents.SmallImageList = mvarCaller.SmallImages
+        lvDependents.SmallImageList = mvarCaller.ImageList16
         lvDependents.Parent = SPDependent
         mvarReferenceParameter = Nothing
         lvDependents.View = View.Details

@@ -55,7 +55,7 @@ Partial Public Class RankAnalysis
         ' Rank Analysis Control
         Me.RankAnalysisControl.Visible = False
         ' Also depends on mvarCaller being set above, because Caller returns that field.
-        Me.RankAnalysisControl.SuperToolTip = Caller.SuperToolTip
+        Me.RankAnalysisControl.SuperToolTip = Caller.C1SuperTooltip
 
         Me.SmartPanelViewer1.Visible = False
 
@@ -210,7 +210,7 @@ Partial Public Class RankAnalysis
             ' A table created after the form's scheme was set would otherwise keep its default
             ' colours, because the ColorSchema setter only reaches tables that already exist.
             mvarDistributionTable.ColorSchema = Me.ColorSchema
-            mvarDistributionTable.ImageList = Caller.ImageList
+            mvarDistributionTable.ImageList = Caller.ImageList16
 
             ' Set DockStyle
             mvarDistributionTable.Dock = DockStyle.Fill
