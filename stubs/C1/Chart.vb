@@ -616,23 +616,23 @@ Namespace C1.Win.C1Chart
     ''' <summary>One part of a visual effect (light, shadow, outline, edge, colors) and its settings.</summary>
     Public Class VisualEffectPart
         Public Property Enabled As Boolean
-        Public Property Transparency As Double
+        Public Property Transparency As Integer
         Public Property Opacity As Double = 1
-        Public Property Offset As Double
-        Public Property Width As Double
+        Public Property Offset As Single
+        Public Property Width As Single
         Public Property Rounding As Double
         Public Property Shape As LightShapeEnum
         Public Property Gradient As LightGradientEnum
-        Public Property Intensity As Double
+        Public Property Intensity As Single
         Public Property Angle As Double
-        Public Property Size As Double
-        Public Property Shift As Double
-        Public Property Scale As Double
-        Public Property Focus As Double
+        Public Property Size As Single
+        Public Property Shift As Single
+        Public Property Scale As Single
+        Public Property Focus As Single
         Public Property Soft As Boolean
-        Public Property Saturation As Double
-        Public Property HueShift As Double
-        Public Property Brightness As Double
+        Public Property Saturation As Integer
+        Public Property HueShift As Integer
+        Public Property Brightness As Integer
     End Class
 
     ''' <summary>A set of visual effects (a preset of the chart, a style of its effects list).</summary>
