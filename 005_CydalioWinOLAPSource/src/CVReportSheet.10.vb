@@ -175,10 +175,10 @@ Partial Public MustInherit Class CVReportSheet
         ' Only the vertical and horizontal directions are swapped. Any other direction is left as
         ' it is.
         Select Case Me.MainPanel.PanelDirection
-            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.VerticalPanels
-                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.HorizontalPanels
-            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.HorizontalPanels
-                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.VerticalPanels
+            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
+                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Horizontal
+            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Horizontal
+                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
         End Select
     End Sub
 
