@@ -35,7 +35,7 @@ Partial Public Class PowerPanels
                         Dim Ext As String = FI.Extension
                         If Ext = ".Cydalio" Then
                             Dim MySolution As Solutions.SolutionFile = Nothing
-                            Dim mS As List(Of Solutions.Solution) = SolutionSource.Solutions
+                            Dim mS As List(Of Solutions.Solution) = SolutionSource.SolutionClient.Solutions
                             ' Only the first loaded solution is searched for the file. An empty
                             ' solution list throws here, and the outer Catch then stops the
                             ' remaining files without any message.
@@ -103,10 +103,10 @@ Partial Public Class PowerPanels
 #Region "Form Load/Closing"
     Private Sub OnRunStartupObjects()
         Try
-            If Me.mEndPage IsNot Nothing Then
+            If Me.DCStartPage IsNot Nothing Then
                 ' A start page that is not a DockStartPage makes this cast throw, and all startup
                 ' objects are then skipped.
-                Dim MyObjects As List(Of Solutions.SolutionFile) = CType(Me.mEndPage, DockStartPage).GetStartupObjects
+                Dim MyObjects As List(Of Solutions.SolutionFile) = CType(Me.DCStartPage, DockStartPage).GetStartupObjects
                 If Not (MyObjects Is Nothing) AndAlso MyObjects.Count > 0 Then
                     Dim mySolutionFile As Solutions.SolutionFile
                     For Each mySolutionFile In MyObjects
@@ -149,10 +149,9 @@ Partial Public Class PowerPanels
             If Me.WindowState = FormWindowState.Minimized Then Me.WindowState = FormWindowState.Normal
             ' Starts at No, so closing is cancelled unless the dialog confirms it.
             MyDiagResult = DialogResult.No
-            Using MyFormClose As New FormClose(Me.CurrentSolution)
-                MyFormClose.DataSource = Me.MdiChildren
+            Using MyFormClose As New FormClose(Me.ColorSchema)
                 MyFormClose.ShowDialog(Me)
-                If MyFormClose.CloseDialogResult Then
+                If MyFormClose.DialogOk Then
                     MyDiagResult = DialogResult.Yes
                 End If
             End Using
@@ -207,7 +206,7 @@ ExitProcess:
             IsNull = MyCurrentDocument Is Nothing
             If IsNull Then GoTo NoCurrentDocument
             ' The cast is not guarded. A current sheet of another type throws to the caller.
-            MySheet = CType(MyCurrentDocument.MyCurrentSheet, Win.OLAP.Source.CVReportSheet)
+            MySheet = CType(MyCurrentDocument.CurrentSheet, Win.OLAP.Source.CVReportSheet)
             GoTo ExitProcess
 NoCurrentDocument:
             MySheet = Nothing
@@ -225,7 +224,7 @@ ExitProcess:
             MyCurrentSheet = Me.CurrentSheet
             IsNull = MyCurrentSheet Is Nothing
             If IsNull Then GoTo NoCurrentSheet
-            MySmartPanelGrouper = MyCurrentSheet.CurrentPanelGrouper
+            MySmartPanelGrouper = MyCurrentSheet.MainPanel
             GoTo ExitProcess
 NoCurrentSheet:
             MySmartPanelGrouper = Nothing
@@ -242,7 +241,7 @@ ExitProcess:
             MyCurrentSheet = Me.CurrentSheet
             IsNull = MyCurrentSheet Is Nothing
             If IsNull Then GoTo NoCurrentSheet
-            MySmartPanelViewer = MyCurrentSheet.CurrentPanelViewer
+            MySmartPanelViewer = MyCurrentSheet.CurrentGroup
             GoTo ExitProcess
 NoCurrentSheet:
             MySmartPanelViewer = Nothing
@@ -288,9 +287,9 @@ ExitProcess:
             IsNull = Me.SolutionSource Is Nothing
             ' An empty solution list is treated like a missing source, so Nothing is returned
             ' instead of an index error.
-            If Not IsNull Then IsNull = Me.SolutionSource.Solutions.Count <= 0
+            If Not IsNull Then IsNull = Me.SolutionSource.SolutionClient.Solutions.Count <= 0
             If IsNull Then GoTo NoSolutionInstantiated
-            MySolution = Me.SolutionSource.Solutions(0)
+            MySolution = Me.SolutionSource.SolutionClient.Solutions(0)
             GoTo ExitProcess
 NoSolutionInstantiated:
             MySolution = Nothing
