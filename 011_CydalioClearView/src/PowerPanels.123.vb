@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     Public ReadOnly Property CurrentSolution() As Solutions.Solution Implements IPowerPanel.CurrentSolution
         Get
-            Dim objReportSheet As IBaseDocument = GetActiveDocument()
+            Dim objReportSheet As IBaseDocument = Me.CurrentDocument
             If Not objReportSheet Is Nothing Then
                 Return (CType(objReportSheet, Solutions.Solution))
             End If
@@ -58,7 +58,7 @@ Partial Public Class PowerPanels
     Public ReadOnly Property PivotGraph() As PivotGraph Implements Cydalio.Win.OLAP.IPivotGraphEvents.PivotGraph
         Get
             ' Nothing when no report sheet is active, so callers must check before drawing charts.
-            Dim objReportSheet As CVReportSheet = GetActiveReportSheet()
+            Dim objReportSheet As CVReportSheet = Me.CurrentSheet
             If Not objReportSheet Is Nothing Then
                 Return objReportSheet.PivotGraph
             End If
@@ -67,7 +67,7 @@ Partial Public Class PowerPanels
     End Property
     Public ReadOnly Property PivotGraph3D() As PivotGraph3D Implements Cydalio.Win.OLAP.IPivotGraph3DEvents.PivotGraph3D
         Get
-            Dim objReportSheet As CVReportSheet = GetActiveReportSheet()
+            Dim objReportSheet As CVReportSheet = Me.CurrentSheet
             If Not objReportSheet Is Nothing Then
                 Return objReportSheet.PivotGraph3D
             Else : Return Nothing
@@ -114,7 +114,7 @@ Partial Public Class PowerPanels
 
     Private Function IsSaveEnabled() As Boolean
         ' True only when an active document has unsaved changes; false with no document.
-        Dim objBaseDocument As IBaseDocument = GetActiveDocument()
+        Dim objBaseDocument As IBaseDocument = Me.CurrentDocument
         If Not objBaseDocument Is Nothing Then
             If objBaseDocument.IsSaved = True Then
                 Return False
@@ -171,7 +171,7 @@ Partial Public Class PowerPanels
 
         ' The comment explorer is handled separately from the cube explorer and only needs an
         ' active document.
-        objReportSheet = GetActiveDocument()
+        objReportSheet = Me.CurrentDocument
         If Not objReportSheet Is Nothing Then
             If Not Me.CommentExplorer Is Nothing Then
                 If Me.CommentExplorer.ItemsRequireInitialisation Then

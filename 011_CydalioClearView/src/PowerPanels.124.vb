@@ -20,7 +20,7 @@ Partial Public Class PowerPanels
         ' keeps its designer state until startup ends.
         If mvarIsStartup Then Return
 
-        BookDoc = CType(GetActiveDocument(), IBaseDocument)
+        BookDoc = CType(Me.CurrentDocument, IBaseDocument)
         ReportSheet = Nothing
         CurrentItem = Nothing
         CurrentTable = Nothing

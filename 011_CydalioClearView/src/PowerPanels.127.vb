@@ -143,7 +143,7 @@ Partial Public Class PowerPanels
         Dim iDocument As IBaseDocument
         Dim bReturn As Boolean
 
-        iDocument = DirectCast(Me.ActiveDocument, IBaseDocument)
+        iDocument = Me.CurrentDocument
         bReturn = iDocument Is Nothing
         If bReturn = True Then
             Exit Sub

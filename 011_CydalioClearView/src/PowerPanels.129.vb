@@ -34,14 +34,14 @@ Partial Public Class PowerPanels
     Private Sub OnRBExportToExcel(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         ' When SaveAsExcel is set, the workbook is only saved and is not opened in Excel.
         Dim MyOpenInExcel As Boolean = Not SaveAsExcel
-        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = GetActiveDocument()
+        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
             ExportTable(MyDocument, False, MyOpenInExcel)
         End If
     End Sub
 
     Private Sub OnRBSaveAsMSReport(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = GetActiveDocument()
+        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
             ExportTable(MyDocument, False)
         End If
@@ -63,7 +63,7 @@ Partial Public Class PowerPanels
     End Sub
 
     Private Sub OnRBSendMailNative(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = GetActiveDocument()
+        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
             ' Native mail attaches the document's Source file.
             Dim MyFileName As String = MyDocument.Source
@@ -78,7 +78,7 @@ Partial Public Class PowerPanels
     End Sub
 
     Private Sub OnRBSendMailExcel(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = GetActiveDocument()
+        Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
             ' Excel mail attaches the pivot table's Filename instead of the document Source.
             Dim MyFileName As String = CType(MyDocument, IPivotTable).Filename

@@ -66,7 +66,7 @@ Partial Public Class PowerPanels
         Dim MySender2 As IPowerPanel
 
         'Tab Document Selection
-        MyDocument = RetrieveActiveDocument()
+        MyDocument = Me.CurrentDocument
         If MyDocument Is Nothing Then Exit Sub
         ' A document already tied to a file is saved in place without showing the dialog.
         If MyDocument.SolutionFile IsNot Nothing Then
@@ -123,7 +123,7 @@ Partial Public Class PowerPanels
         Dim MySender2 As IPowerPanel
 
         'Tab Document Selection
-        MyDocument = RetrieveActiveDocument()
+        MyDocument = Me.CurrentDocument
         If MyDocument Is Nothing Then Exit Sub
 
         MySender2 = Me

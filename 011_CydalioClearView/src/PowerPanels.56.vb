@@ -83,49 +83,49 @@ Partial Public Class PowerPanels
 		' Any other sender, including ribbon buttons, falls to Case Else.
 		Select Case True
 			Case MySender Is MenuInsertOlapReport
-				MyReportSheet = GetSelectedReportSheet()
+				MyReportSheet = Me.CurrentSheet
 				If (MyReportSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MyParser = GetParserBuilder()
 				MyReportSheet.AddOlapReport(MyParser)
 			Case MySender Is MenuInsertOlapEditor
-				MyRepSheet = GetSelectedReportSheet()
+				MyRepSheet = Me.CurrentSheet
 				If (MyRepSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MyPivot = DockControlPivotData()
 				MyRepSheet.AddPivotData(MyPivot)
 			Case MySender Is MenuInsertSegmentation
-				MySegmentationSheet = GetSelectedReportSheet()
+				MySegmentationSheet = Me.CurrentSheet
 				If (MySegmentationSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MySAData = DockControlSegmentation()
 				MySegmentationSheet.AddSegmentation(MySAData)
 			Case MySender Is MenuInsertRankTrend
-				MyRankSheet = GetSelectedReportSheet()
+				MyRankSheet = Me.CurrentSheet
 				If (MyRankSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MyRankSA = DockControlRankSA()
 				MyRankSheet.AddGraphData(MyRankSA)
 			Case MySender Is MenuInsertSqlQuery
-				MySQLSheet = GetSelectedReportSheet()
+				MySQLSheet = Me.CurrentSheet
 				If (MySQLSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MySQLData = DockControlSQLData()
 				MySQLSheet.AddSQLData(MySQLData)
 			Case MySender Is MenuInsertDAXQuery
-				MyDAXSheet = GetSelectedReportSheet()
+				MyDAXSheet = Me.CurrentSheet
 				If (MyDAXSheet Is Nothing) Then
 					Exit Sub
 				End If
 				MyDAXData = DockControlDAXData()
 				MyDAXSheet.AddDAXData(MyDAXData)
 			Case MySender Is MenuInsertWebUrl
-				MyWebSheet = GetSelectedReportSheet()
+				MyWebSheet = Me.CurrentSheet
 				If (MyWebSheet Is Nothing) Then
 					Exit Sub
 				End If
@@ -151,7 +151,7 @@ Partial Public Class PowerPanels
 					End Try
 				End If
 			Case MySender Is MenuInsertRSReport
-				MyInsertSheet = GetSelectedReportSheet()
+				MyInsertSheet = Me.CurrentSheet
 				If (MyInsertSheet Is Nothing) Then
 					Exit Sub
 				End If
@@ -194,7 +194,7 @@ Partial Public Class PowerPanels
 				If MyData Is Nothing Then
 					Exit Sub
 				End If
-				MyScrollSheet = GetSelectedReportSheet()
+				MyScrollSheet = Me.CurrentSheet
 				If MyScrollSheet Is Nothing Then
 					Exit Sub
 				End If
@@ -228,7 +228,7 @@ Partial Public Class PowerPanels
 				If MyDesignData Is Nothing Then
 					Exit Sub
 				End If
-				MyDesignSheet = GetSelectedReportSheet()
+				MyDesignSheet = Me.CurrentSheet
 				If MyDesignSheet Is Nothing Then
 					Exit Sub
 				End If
@@ -256,7 +256,7 @@ Partial Public Class PowerPanels
 
 		' Both lookups run before either result is checked.
 		MyPanel = GetDockControl()
-		MyReportSheet = GetSelectedReportSheet()
+		MyReportSheet = Me.CurrentSheet
 		If MyPanel Is Nothing Then
 			Exit Sub
 		End If
