@@ -324,6 +324,34 @@ Public Enum PivotExceptionConnector
     PEC_BottomPercent
     PEC_AboveAverage
     PEC_BelowAverage
+    Equal = PEC_Equal
+    NotEqual = PEC_Different
+    GreaterThan = PEC_More
+    GreaterThanOrEqual = PEC_MoreOrEqual
+    LessThan = PEC_Less
+    LessThanOrEqual = PEC_LessOrEqual
+    Between = PEC_Between
+    Outside = PEC_Outside
+    Top = PEC_Top
+    TopPercent = PEC_TopPercent
+    Bottom = PEC_Bottom
+    BottomPercent = PEC_BottomPercent
+    AboveAverage = PEC_AboveAverage
+    BelowAverage = PEC_BelowAverage
+    PivotExceptionEqual = PEC_Equal
+    PivotExceptionNotEqual = PEC_Different
+    PivotExceptionGreater = PEC_More
+    PivotExceptionGreaterOrEqual = PEC_MoreOrEqual
+    PivotExceptionSmaller = PEC_Less
+    PivotExceptionSmallerOrEqual = PEC_LessOrEqual
+    PivotExceptionBetween = PEC_Between
+    PivotExceptionNotBetween = PEC_Outside
+    PivotExceptionTop = PEC_Top
+    PivotExceptionTopPercent = PEC_TopPercent
+    PivotExceptionBottom = PEC_Bottom
+    PivotExceptionBottomPercent = PEC_BottomPercent
+    PivotExceptionAboveAverage = PEC_AboveAverage
+    PivotExceptionBelowAverage = PEC_BelowAverage
 End Enum
 
 ''' <summary>

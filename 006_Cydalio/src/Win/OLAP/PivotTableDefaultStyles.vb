@@ -17,5 +17,15 @@ Public Enum PivotTableDefaultStyles
     Style_8
     Style_9
     Style_10
+    Style1 = Style_1
+    Style2 = Style_2
+    Style3 = Style_3
+    Style4 = Style_4
+    Style5 = Style_5
+    Style6 = Style_6
+    Style7 = Style_7
+    Style8 = Style_8
+    Style9 = Style_9
+    Style10 = Style_10
 End Enum
 End Namespace
