@@ -48,11 +48,11 @@ Partial Public Class PowerWindow
 
         ' The image is assigned only while none is set, so an image set elsewhere is kept.
         If Me.DocumentLabel.SmallImage Is Nothing Then
-            Me.DocumentLabel.SmallImage = Me.ImageList.Images(23)
+            Me.DocumentLabel.SmallImage = Me.ImageList16.Images(23)
         End If
 
         If Me.CubeLabel.SmallImage Is Nothing Then
-            Me.CubeLabel.SmallImage = Me.ImageList.Images(34)
+            Me.CubeLabel.SmallImage = Me.ImageList16.Images(34)
         End If
 
         Me.ServerCaptionLabel.Text = "Server" & ": "

@@ -213,7 +213,7 @@ Partial Public Class PowerWindow
                         ' measures are listed again below for the 3D combined graph.
                         For Each m As PivotMeasure In Data
                             Dim gmi As New ToolStripMenuItem(m.Caption)
-                            gmi.Image = Me.ImageList.Images(77)
+                            gmi.Image = Me.ImageList16.Images(77)
                             Dim gq As New PivotGraphQuery
                             gq.Caption = m.Caption
                             gq.UniqueName = m.UniqueName
@@ -246,7 +246,7 @@ Partial Public Class PowerWindow
 
                         For Each m As PivotMeasure In Data
                             Dim cg_mi As New ToolStripMenuItem(m.Caption)
-                            cg_mi.Image = Me.ImageList.Images(77)
+                            cg_mi.Image = Me.ImageList16.Images(77)
                             ' This uses PivotGraph3DQuery rather than PivotGraphQuery, so the
                             ' shared OnAddGraphToPanel handler can tell the combined graph apart
                             ' from the 2D one.

@@ -38,7 +38,7 @@ Partial Public Class PowerWindow
 
         RowAxisFunctionSplitButton = New C1.Win.C1Ribbon.RibbonSplitButton
         RowAxisFunctionSplitButton.Text = GetResourceString(MessageSet.AxisFunctions)
-        RowAxisFunctionSplitButton.SmallImage = Me.ImageList.Images(56)
+        RowAxisFunctionSplitButton.SmallImage = Me.ImageList16.Images(56)
 
         CreateButton = New CVRibbonButton
         CreateFunctionMenu = New C1.Win.C1Ribbon.RibbonMenu
@@ -107,7 +107,7 @@ Partial Public Class PowerWindow
 
         ColumnAxisFunctionSplitButton = New C1.Win.C1Ribbon.RibbonSplitButton
         ColumnAxisFunctionSplitButton.Text = GetResourceString(MessageSet.AxisFunctions)
-        ColumnAxisFunctionSplitButton.SmallImage = Me.ImageList.Images(55)
+        ColumnAxisFunctionSplitButton.SmallImage = Me.ImageList16.Images(55)
 
         CreateButton = New CVRibbonButton
         CreateFunctionMenu = New C1.Win.C1Ribbon.RibbonMenu

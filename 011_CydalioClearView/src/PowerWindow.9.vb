@@ -111,14 +111,14 @@ Partial Public Class PowerWindow
         MyMenu = New C1.Win.C1Ribbon.RibbonMenu()
         MyMenu.Tag = MyPivotMeasure
         MyMenu.Text = MyTitle
-        MyMenu.SmallImage = ImageList.Images(77)
+        MyMenu.SmallImage = ImageList16.Images(77)
         MyEditButton = New C1.Win.C1Ribbon.RibbonButton(GetCaption(642))
         ' Each action finds its measure through the button's Tag.
         MyEditButton.Tag = MyPivotMeasure
         AddHandler MyEditButton.Click, AddressOf Me.OnEditDistribution
         MyMenu.Items.Add(MyEditButton)
         MyRemoveButton = New C1.Win.C1Ribbon.RibbonButton(Language.GetName(622))
-        MyRemoveButton.SmallImage = ImageList.Images(7)
+        MyRemoveButton.SmallImage = ImageList16.Images(7)
         MyRemoveButton.Tag = MyPivotMeasure
         AddHandler MyRemoveButton.Click, AddressOf Me.OnRemoveDistribution
         MyMenu.Items.Add(MyRemoveButton)

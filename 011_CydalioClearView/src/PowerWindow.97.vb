@@ -144,41 +144,41 @@ Partial Public Class PowerWindow
         Dim oid2 As SnapshotSimpleIcons = CType(rcb.Tag, SnapshotSimpleIcons)
         Select Case oid2
             Case SnapshotSimpleIcons.Arrows
-                RTBIconDown.SmallImage = Me.ImageList.Images(141)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(142)
-                RTBIconUp.SmallImage = Me.ImageList.Images(140)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(141)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(142)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(140)
             Case SnapshotSimpleIcons.ArrowsGray
-                RTBIconDown.SmallImage = Me.ImageList.Images(144)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(145)
-                RTBIconUp.SmallImage = Me.ImageList.Images(143)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(144)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(145)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(143)
             Case SnapshotSimpleIcons.Triangles
-                RTBIconDown.SmallImage = Me.ImageList.Images(132)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(133)
-                RTBIconUp.SmallImage = Me.ImageList.Images(131)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(132)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(133)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(131)
             Case SnapshotSimpleIcons.TrianglesGray
-                RTBIconDown.SmallImage = Me.ImageList.Images(135)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(136)
-                RTBIconUp.SmallImage = Me.ImageList.Images(134)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(135)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(136)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(134)
             Case SnapshotSimpleIcons.Chevrons
-                RTBIconDown.SmallImage = Me.ImageList.Images(129)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(130)
-                RTBIconUp.SmallImage = Me.ImageList.Images(128)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(129)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(130)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(128)
             Case SnapshotSimpleIcons.ChevronsGray
-                RTBIconDown.SmallImage = Me.ImageList.Images(123)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(124)
-                RTBIconUp.SmallImage = Me.ImageList.Images(122)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(123)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(124)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(122)
             Case SnapshotSimpleIcons.Circles
-                RTBIconDown.SmallImage = Me.ImageList.Images(138)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(139)
-                RTBIconUp.SmallImage = Me.ImageList.Images(137)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(138)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(139)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(137)
             Case SnapshotSimpleIcons.Flags
-                RTBIconDown.SmallImage = Me.ImageList.Images(126)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(127)
-                RTBIconUp.SmallImage = Me.ImageList.Images(125)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(126)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(127)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(125)
             Case SnapshotSimpleIcons.Signs
-                RTBIconDown.SmallImage = Me.ImageList.Images(147)
-                RTBIconFlat.SmallImage = Me.ImageList.Images(148)
-                RTBIconUp.SmallImage = Me.ImageList.Images(146)
+                RTBIconDown.SmallImage = Me.ImageList16.Images(147)
+                RTBIconFlat.SmallImage = Me.ImageList16.Images(148)
+                RTBIconUp.SmallImage = Me.ImageList16.Images(146)
         End Select
 
         ' The choice is stored on the snapshot only after the button images are set, while the
