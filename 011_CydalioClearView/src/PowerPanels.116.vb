@@ -263,6 +263,7 @@ Partial Public Class PowerPanels
         Me.PrepareNavigationPages()
 
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
+        Me.PrepareLicenceMenus()
 
         mvarCmdArgs = MyCmdArgs
 
