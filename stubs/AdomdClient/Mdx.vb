@@ -4,7 +4,7 @@
 ' NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties), CELL PROPERTIES
 ' (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
-' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Item(n), ranges (a:b),
+' .LastChild/.Siblings/.DefaultMember/.CurrentMember/.PrevMember/.NextMember/.Lag/.Lead/.Item(n), ranges (a:b),
 ' CrossJoin or *, Generate, Filter and IIf (comparisons, IS, AND/OR/NOT, + - * /, NULL,
 ' .Name/.Caption/.UniqueName/.Properties("...")) and the functions listed in Call.
 ' A cell is the sum of the chosen measure over the fact rows under every coordinate member.
@@ -765,7 +765,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
 
         Private Shared Function IsFunction(word As String) As Boolean
             Return {"MEMBERS", "ALLMEMBERS", "CHILDREN", "PARENT", "FIRSTCHILD", "LASTCHILD", "SIBLINGS", "DEFAULTMEMBER",
-                    "CURRENTMEMBER", "PREVMEMBER", "NEXTMEMBER", "FIRSTSIBLING", "LASTSIBLING", "LEVEL", "HIERARCHY", "DIMENSION", "ITEM", "NAME", "UNIQUENAME"}.Contains(word.ToUpperInvariant())
+                    "CURRENTMEMBER", "PREVMEMBER", "NEXTMEMBER", "FIRSTSIBLING", "LASTSIBLING", "LEVEL", "HIERARCHY", "DIMENSION", "ITEM",
+                    "NAME", "CAPTION", "UNIQUENAME", "PROPERTIES", "LAG", "LEAD"}.Contains(word.ToUpperInvariant())
         End Function
 
         Private Shared Function Matches(m As Member, part As Token) As Boolean
@@ -813,6 +814,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Case "CURRENTMEMBER"
                         Dim h = ToMember(current).Hierarchy
                         current = If(Me.Current.ContainsKey(h), Me.Current(h), h.Root)
+                    Case "LAG", "LEAD"
+                        Expect("(")
+                        Dim n = CInt(NumberOf(ParseSum())) * If(word = "LAG", -1, 1)
+                        Expect(")")
+                        Dim m = ToMember(current)
+                        Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level).ToList()
+                        Dim i = peers.IndexOf(m) + n
+                        current = If(i >= 0 AndAlso i < peers.Count, peers(i), Nothing)
                     Case "PREVMEMBER", "NEXTMEMBER", "FIRSTSIBLING", "LASTSIBLING"
                         Dim m = ToMember(current)
                         Dim peers = m.Hierarchy.MemberList.Where(Function(x) x.Level Is m.Level AndAlso (word.EndsWith("MEMBER") OrElse x.ParentMember Is m.ParentMember)).ToList()
@@ -903,6 +912,20 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                         If name = "TOPCOUNT" Then tuples.Reverse()
                     End If
                     Return tuples.Take(CInt(args(1))).ToList()
+                Case "TOPPERCENT", "BOTTOMPERCENT", "TOPSUM", "BOTTOMSUM"
+                    ' The best (or worst) tuples by the expression until their running total
+                    ' reaches the value, or that percentage of the set's total.
+                    Dim tuples = ToSet(args(0)).OrderBy(Function(t) Numeric(t, args(2))).ToList()
+                    If name.StartsWith("TOP") Then tuples.Reverse()
+                    Dim values = tuples.Select(Function(t) Math.Max(Numeric(t, args(2)), 0)).ToList()
+                    Dim limit = NumberOf(args(1)) * If(name.EndsWith("PERCENT"), values.Sum() / 100, 1)
+                    Dim kept As New List(Of Member()), running = 0.0
+                    For i = 0 To tuples.Count - 1
+                        If running >= limit Then Exit For
+                        kept.Add(tuples(i))
+                        running += values(i)
+                    Next
+                    Return kept
                 Case "ORDER"
                     Dim tuples = ToSet(args(0))
                     Dim ordered = tuples.OrderBy(Function(t) Numeric(t, args(1))).ToList()
