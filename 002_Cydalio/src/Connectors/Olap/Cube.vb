@@ -284,11 +284,14 @@ Namespace Connectors.Olap
         End Property
 
         ''' <summary>
-        ''' Always Nothing in this class.
+        ''' The server's named set groups followed by the user's; MyRefresh reloads both.
         ''' </summary>
-        Public ReadOnly Property NamedSetGroups() As NamedSetGroups
+        Public ReadOnly Property NamedSetGroups(Optional ByVal MyRefresh As Boolean = False) As NamedSetGroups
             Get
-                Return Nothing
+                Dim MyGroups As New NamedSetGroups(Me)
+                MyGroups.AddRange(Me.ServerNamedSetGroups(MyRefresh))
+                MyGroups.AddRange(Me.UserNamedSetGroups(MyRefresh))
+                Return MyGroups
             End Get
         End Property
 
@@ -305,7 +308,7 @@ Namespace Connectors.Olap
 
                 If Me.mvarServerNamedSetGroups IsNot Nothing AndAlso Me.mvarServerNamedSetGroups.Count > 0 Then
                     For Each NamedSetGroup In Me.mvarServerNamedSetGroups
-                        For Each MyNamedSet In MyNamedSets
+                        For Each MyNamedSet In NamedSetGroup.NamedSets
                             MyNamedSets.Add(MyNamedSet)
                         Next MyNamedSet
                     Next NamedSetGroup
@@ -313,7 +316,7 @@ Namespace Connectors.Olap
 
                 If Me.UserNamedSetGroups(MyRefresh).Count > 0 Then
                     For Each NamedSetGroup In Me.mvarUserNamedSetGroups
-                        For Each MyNamedSet In MyNamedSets
+                        For Each MyNamedSet In NamedSetGroup.NamedSets
                             MyNamedSets.Add(MyNamedSet)
                         Next MyNamedSet
                     Next NamedSetGroup

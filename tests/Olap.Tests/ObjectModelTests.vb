@@ -1,0 +1,32 @@
+Imports Cydalio.Connectors.Olap
+Imports Xunit
+
+''' <summary>
+''' The cube's object model over the stand-in's sample cube, as the cube tree reads it: its named
+''' sets through their groups, and a level's properties by position and by unique name.
+''' </summary>
+Public Class ObjectModelTests
+
+    Private Shared Function SalesCube() As Cube
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Return MyServer.Databases("Sales Sample").Cubes("Sales")
+    End Function
+
+    <Fact>
+    Public Sub TheCubeListsItsNamedSetsThroughTheirGroups()
+        Dim MyCube As Cube = SalesCube()
+        Assert.Equal({1}, MyCube.NamedSetGroups(True).Select(Function(G) G.NamedSets.Count).ToArray())
+        Assert.Equal({"[Bike Products]"}, MyCube.NamedSets(False).Select(Function(S) S.UniqueName).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ALevelPropertyIsFoundByPositionAndByUniqueName()
+        Dim MyProperties As LevelProperties = SalesCube().Dimensions("[Product]").Hierarchies(0).Levels("[Product].[Product].[Product]").LevelProperties
+        Assert.Equal(1, MyProperties.Count)
+        Assert.EndsWith(".[Color]", MyProperties(0).UniqueName)
+        Assert.Same(MyProperties(0), MyProperties.ItemByUniqueName(MyProperties(0).UniqueName))
+    End Sub
+
+End Class
