@@ -31,7 +31,7 @@ Partial Public Class PowerPanels
     Private Sub SetGraph2DMenus()
         ' CType throws InvalidCastException if the active pivot is not a PivotGraph, but a Nothing
         ' pivot passes through as Nothing.
-        Dim oPivotGraph As PivotGraph = CType(GetActivePivot(), PivotGraph)
+        Dim oPivotGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
 
         If oPivotGraph Is Nothing Then Return
         If oPivotGraph.PivotTableData Is Nothing Then Return
@@ -219,8 +219,8 @@ Partial Public Class PowerPanels
                 RTBAxisXPositionBottom.Pressed = oPivotGraph.Settings.AxisX.Visible AndAlso Not oPivotGraph.Settings.AxisX.Opposite
                 RTBAxisXPositionNone.Pressed = Not oPivotGraph.Settings.AxisX.Visible
                 ' Only an exactly empty title presses None; any other text presses Show.
-                RTBAxisXTitleNone.Pressed = String.Equals(GetActivePivot().Settings.AxisX.Text, String.Empty)
-                RTBAxisXTitleShow.Pressed = Not String.Equals(GetActivePivot().Settings.AxisX.Text, String.Empty)
+                RTBAxisXTitleNone.Pressed = String.Equals(Me.PivotGraph.Settings.AxisX.Text, String.Empty)
+                RTBAxisXTitleShow.Pressed = Not String.Equals(Me.PivotGraph.Settings.AxisX.Text, String.Empty)
             End If
 
             'Axis Y position
@@ -228,9 +228,9 @@ Partial Public Class PowerPanels
             RTBAxisYPositionLeft.Pressed = False
             RTBAxisYPositionNone.Pressed = False
             If oPivotGraph.HasAxisY Then
-                RTBAxisYPositionRight.Pressed = GetActivePivot().Settings.AxisY.Visible AndAlso GetActivePivot().Settings.AxisY.Opposite
-                RTBAxisYPositionLeft.Pressed = GetActivePivot().Settings.AxisY.Visible AndAlso Not GetActivePivot().Settings.AxisY.Opposite
-                RTBAxisYPositionNone.Pressed = Not GetActivePivot().Settings.AxisY.Visible
+                RTBAxisYPositionRight.Pressed = Me.PivotGraph.Settings.AxisY.Visible AndAlso Me.PivotGraph.Settings.AxisY.Opposite
+                RTBAxisYPositionLeft.Pressed = Me.PivotGraph.Settings.AxisY.Visible AndAlso Not Me.PivotGraph.Settings.AxisY.Opposite
+                RTBAxisYPositionNone.Pressed = Not Me.PivotGraph.Settings.AxisY.Visible
             End If
 
             'Axis Y number format

@@ -75,7 +75,7 @@ Partial Public Class PowerPanels
 
         If lvarTabIsNothing Then
 
-            lvarPivotGraph = CType(GetCurrentPivotGraph(), PivotGraph)
+            lvarPivotGraph = CType(Me.PivotGraph, PivotGraph)
 
             lvarTabIsNothing = (lvarPivotGraph Is Nothing)
 

@@ -23,7 +23,7 @@ Partial Public Class PowerPanels
 		Dim MyPivots As Cydalio.Win.OLAP.PivotTable
 		Dim MyEditor As PowerMDXDesigner
 
-		MyPivots = GetSelectedPivotTable()
+		MyPivots = Me.PivotTable
 		If (MyPivots Is Nothing) Then
 			Exit Sub
 		End If
