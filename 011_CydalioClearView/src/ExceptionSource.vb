@@ -185,8 +185,8 @@ Public Class ExceptionSource
 
             ' Cell_0 stays 0 when there are no measures or the measure name is not found. The
             ' "Percent In Set" cells are then left blank.
-            If Not MyPivotTable.PivotMeasures Is Nothing Then
-                Dim myPivotMeasure As PivotMeasure = MyPivotTable.PivotMeasures(MyException.MeasureName)
+            If Not MyPivotTable.PivotData.PivotMeasures Is Nothing Then
+                Dim myPivotMeasure As PivotMeasure = MyPivotTable.PivotData.PivotMeasures(MyException.MeasureName)
                 If Not myPivotMeasure Is Nothing Then
                     Cell_0 = myPivotMeasure.Sum
                 End If

@@ -53,11 +53,11 @@ Partial Public Class PowerPanels
 
         If MyPivotTable Is Nothing Then Exit Sub
 
-        If MyPivotTable.PivotMeasures Is Nothing Then Exit Sub
+        If MyPivotTable.PivotData.PivotMeasures Is Nothing Then Exit Sub
 
-        If MyPivotTable.PivotMeasures.Count <= 0 Then Exit Sub
+        If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
-        MyPivotMeasures = CType(MyPivotTable.PivotMeasures.Clone, PivotMeasures)
+        MyPivotMeasures = CType(MyPivotTable.PivotData.PivotMeasures.Clone, PivotMeasures)
 
         If MyPivotMeasures Is Nothing Then Exit Sub
 
@@ -220,7 +220,7 @@ Partial Public Class PowerPanels
 
         If MyPivotTable Is Nothing Then Exit Sub
 
-        If MyPivotTable.PivotMeasures.Count <= 0 Then Exit Sub
+        If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
         MyPivotTable.ExecuteCommand(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
 

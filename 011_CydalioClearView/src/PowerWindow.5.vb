@@ -26,15 +26,15 @@ Partial Public Class PowerWindow
         'CONDITION
         If MyPivotTable Is Nothing Then
             Exit Sub
-        ElseIf MyPivotTable.PivotMeasures Is Nothing Then
+        ElseIf MyPivotTable.PivotData.PivotMeasures Is Nothing Then
             Exit Sub
-        ElseIf MyPivotTable.PivotMeasures.Count <= 0 Then
+        ElseIf MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then
             Exit Sub
         End If
 
         ' The dialog is given the clone rather than the table's own collection. The clone is
         ' checked again because it can come back Nothing or empty.
-        MyPivotMeasures = MyPivotTable.PivotMeasures.Clone()
+        MyPivotMeasures = MyPivotTable.PivotData.PivotMeasures.Clone()
 
         If MyPivotMeasures Is Nothing Then
             Exit Sub

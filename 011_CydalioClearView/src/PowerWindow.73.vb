@@ -126,8 +126,8 @@ Partial Public Class PowerWindow
                 'checked on the Pivot table in order to re-draw the pivot Graph.
                 If MyData Is Nothing Then Exit Sub
                 If MyData.GetType IsNot GetType(PivotGraphQuery) Then Exit Sub
-                If MySender.PivotMeasures Is Nothing Then Exit Sub
-                If MySender.PivotMeasures.Count <= 0 Then Exit Sub
+                If MySender.PivotData.PivotMeasures Is Nothing Then Exit Sub
+                If MySender.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
                 objPivotGraphQuery = CType(MyData, PivotGraphQuery)
                 If String.IsNullOrEmpty(objPivotGraphQuery.UniqueName) Then Exit Sub
@@ -144,14 +144,14 @@ Partial Public Class PowerWindow
                 ' key, it is read as a "|"-separated list. For example, "A|B" looks up "A" and
                 ' then "B". Empty pieces from "A||B" or a trailing "|" are skipped, and so are
                 ' names the table does not know.
-                objPivotMeasure = CType(MySender.PivotMeasures.Item(objPivotGraphQuery.UniqueName), PivotMeasure)
+                objPivotMeasure = CType(MySender.PivotData.PivotMeasures.Item(objPivotGraphQuery.UniqueName), PivotMeasure)
                 If objPivotMeasure Is Nothing Then
                     aryUniqueNames = objPivotGraphQuery.UniqueName.Split("|"c)
                     If aryUniqueNames IsNot Nothing AndAlso aryUniqueNames.Length > 0 Then
                         For Each szUniqueName In aryUniqueNames
                             If Not String.IsNullOrEmpty(szUniqueName) Then
-                                If MySender.PivotMeasures.Item(szUniqueName) IsNot Nothing Then
-                                    objPivotMeasures1.Add(MySender.PivotMeasures.Item(szUniqueName))
+                                If MySender.PivotData.PivotMeasures.Item(szUniqueName) IsNot Nothing Then
+                                    objPivotMeasures1.Add(MySender.PivotData.PivotMeasures.Item(szUniqueName))
                                 End If
                             End If
                         Next
@@ -166,14 +166,14 @@ Partial Public Class PowerWindow
                 If Not String.IsNullOrEmpty(objPivotGraphQuery.UniqueName2) Then
                     ' This reuses objPivotMeasure. When UniqueName2 is set, the exit check below
                     ' sees the result of this lookup, not the first one.
-                    objPivotMeasure = CType(MySender.PivotMeasures.Item(objPivotGraphQuery.UniqueName2), PivotMeasure)
+                    objPivotMeasure = CType(MySender.PivotData.PivotMeasures.Item(objPivotGraphQuery.UniqueName2), PivotMeasure)
                     If objPivotMeasure Is Nothing Then
                         szUniqueNames2 = objPivotGraphQuery.UniqueName2.Split("|"c)
                         If szUniqueNames2 IsNot Nothing AndAlso szUniqueNames2.Length > 0 Then
                             For Each szUniqueName2 In szUniqueNames2
                                 If Not String.IsNullOrEmpty(szUniqueName2) Then
-                                    If MySender.PivotMeasures.Item(szUniqueName2) IsNot Nothing Then
-                                        objPivotMeasures2.Add(MySender.PivotMeasures.Item(szUniqueName2))
+                                    If MySender.PivotData.PivotMeasures.Item(szUniqueName2) IsNot Nothing Then
+                                        objPivotMeasures2.Add(MySender.PivotData.PivotMeasures.Item(szUniqueName2))
                                     End If
                                 End If
                             Next
@@ -209,8 +209,8 @@ Partial Public Class PowerWindow
             Case PivotTableEvents.AfterCopyGraph3DQuery
                 If MyData Is Nothing Then Exit Sub
                 If MyData.GetType IsNot GetType(PivotGraph3DQuery) Then Exit Sub
-                If MySender.PivotMeasures Is Nothing Then Exit Sub
-                If MySender.PivotMeasures.Count <= 0 Then Exit Sub
+                If MySender.PivotData.PivotMeasures Is Nothing Then Exit Sub
+                If MySender.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
                 objPivotGraph3DQuery = CType(MyData, PivotGraph3DQuery)
                 If String.IsNullOrEmpty(objPivotGraph3DQuery.UniqueName) Then Exit Sub
@@ -225,14 +225,14 @@ Partial Public Class PowerWindow
                 objPivotMeasures3 = New PivotMeasures
                 ' The 3D path has no second series. A direct match uses the single-measure
                 ' overload of CreatePivotGraph3D, and split names use the collection overload.
-                objCurrentMeasure = CType(MySender.PivotMeasures.Item(objPivotGraph3DQuery.UniqueName), PivotMeasure)
+                objCurrentMeasure = CType(MySender.PivotData.PivotMeasures.Item(objPivotGraph3DQuery.UniqueName), PivotMeasure)
                 If objCurrentMeasure Is Nothing Then
                     ary3DUniqueNames = objPivotGraph3DQuery.UniqueName.Split("|"c)
                     If ary3DUniqueNames IsNot Nothing AndAlso ary3DUniqueNames.Length > 0 Then
                         For Each szSelectedUniqueName In ary3DUniqueNames
                             If Not String.IsNullOrEmpty(szSelectedUniqueName) Then
-                                If MySender.PivotMeasures.Item(szSelectedUniqueName) IsNot Nothing Then
-                                    objPivotMeasures3.Add(MySender.PivotMeasures.Item(szSelectedUniqueName))
+                                If MySender.PivotData.PivotMeasures.Item(szSelectedUniqueName) IsNot Nothing Then
+                                    objPivotMeasures3.Add(MySender.PivotData.PivotMeasures.Item(szSelectedUniqueName))
                                 End If
                             End If
                         Next
@@ -387,7 +387,7 @@ Partial Public Class PowerWindow
                 ' it.
                 If MyData Is Nothing Then Exit Select
                 If MyData.GetType IsNot GetType(PivotMeasure) Then Exit Select
-                If MySender.PivotMeasures IsNot Nothing Then
+                If MySender.PivotData.PivotMeasures IsNot Nothing Then
                     Me.RefreshActiveTabColumnsName(CType(MyData, PivotMeasure))
                 End If
 
@@ -427,7 +427,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(My.Resources.Updating & " (" & My.Resources.CalculatedMeasures & ")...", True)
                 If MyData Is Nothing Then Exit Select
                 If MyData.GetType IsNot GetType(PivotMeasure) Then Exit Select
-                If MySender.PivotMeasures IsNot Nothing Then
+                If MySender.PivotData.PivotMeasures IsNot Nothing Then
                     Me.RefreshActiveTabColumnsName(CType(MyData, PivotMeasure))
                 End If
 
@@ -435,7 +435,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(My.Resources.Ready, False)
                 If MyData Is Nothing Then Exit Select
                 If MyData.GetType IsNot GetType(PivotMeasure) Then Exit Select
-                If MySender.PivotMeasures IsNot Nothing Then
+                If MySender.PivotData.PivotMeasures IsNot Nothing Then
                     Me.RefreshActiveTabColumnsName(CType(MyData, PivotMeasure))
                 End If
 
@@ -449,7 +449,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(My.Resources.Ready, False)
                 If MyData Is Nothing Then Exit Select
                 If MyData.GetType IsNot GetType(PivotMeasure) Then Exit Select
-                If MySender.PivotMeasures IsNot Nothing Then
+                If MySender.PivotData.PivotMeasures IsNot Nothing Then
                     Me.RefreshActiveTabColumnsName(CType(MyData, PivotMeasure))
                 End If
 

@@ -50,9 +50,9 @@ Partial Public Class PowerWindow
 
         MyPivotTable = GetPivotTable()
         If MyPivotTable Is Nothing Then Return
-        If MyPivotTable.PivotMeasures Is Nothing Then Return
-        If MyPivotTable.PivotMeasures.Count <= 0 Then Return
-        MyPivotMeasures = CType(MyPivotTable.PivotMeasures.Clone(), PivotMeasures)
+        If MyPivotTable.PivotData.PivotMeasures Is Nothing Then Return
+        If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Return
+        MyPivotMeasures = CType(MyPivotTable.PivotData.PivotMeasures.Clone(), PivotMeasures)
         If MyPivotMeasures Is Nothing Then Return
         If MyPivotMeasures.Count <= 0 Then Return
         MyPivotMeasure = Nothing
@@ -141,7 +141,7 @@ Partial Public Class PowerWindow
         If MyDistributionAnalysis.Intervals.Count <= 0 Then Return
         MyPivotTable = GetPivotTable()
         If MyPivotTable Is Nothing Then Return
-        If MyPivotTable.PivotMeasures.Count <= 0 Then Return
+        If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Return
         MyPivotTable.HandlePivotTableOperation(PivotTableOperations.Distribution, MyDistributionAnalysis)
     End Sub
 

@@ -154,11 +154,11 @@ Namespace Global.Cydalio.ClearView
                         Exit Sub
                     End If
 
-                    If MySender.PivotMeasures Is Nothing Then
+                    If MySender.PivotData.PivotMeasures Is Nothing Then
                         Exit Sub
                     End If
 
-                    If MySender.PivotMeasures.Count <= 0 Then
+                    If MySender.PivotData.PivotMeasures.Count <= 0 Then
                         Exit Sub
                     End If
 
@@ -192,7 +192,7 @@ Namespace Global.Cydalio.ClearView
                     ' split on "|". For example, "A|B||C" tries A, B and C, skipping the empty
                     ' piece. Names that the sender's measures do not contain are dropped without
                     ' notice.
-                    MyPivotMeasure = CType(MySender.PivotMeasures.Find(MyPivotGraphQuery.UniqueName), PivotMeasure)
+                    MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraphQuery.UniqueName), PivotMeasure)
 
                     If MyPivotMeasure Is Nothing Then
                         MyUniqueNames = MyPivotGraphQuery.UniqueName.Split("|"c)
@@ -200,8 +200,8 @@ Namespace Global.Cydalio.ClearView
                         If MyUniqueNames IsNot Nothing AndAlso MyUniqueNames.Length > 0 Then
                             For Each MyUniqueName As String In MyUniqueNames
                                 If Not String.IsNullOrEmpty(MyUniqueName) Then
-                                    If MySender.PivotMeasures.Find(MyUniqueName) IsNot Nothing Then
-                                        MyPivotMeasures.Add(MySender.PivotMeasures.Find(MyUniqueName))
+                                    If MySender.PivotData.PivotMeasures.Find(MyUniqueName) IsNot Nothing Then
+                                        MyPivotMeasures.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName))
                                     End If
                                 End If
                             Next
@@ -215,7 +215,7 @@ Namespace Global.Cydalio.ClearView
                     MyPivotMeasures2 = New PivotMeasures
 
                     If Not String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName2) Then
-                        MyPivotMeasure = CType(MySender.PivotMeasures.Find(MyPivotGraphQuery.UniqueName2), PivotMeasure)
+                        MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraphQuery.UniqueName2), PivotMeasure)
 
                         If MyPivotMeasure Is Nothing Then
                             MyUniqueNames2 = MyPivotGraphQuery.UniqueName2.Split("|"c)
@@ -223,8 +223,8 @@ Namespace Global.Cydalio.ClearView
                             If MyUniqueNames2 IsNot Nothing AndAlso MyUniqueNames2.Length > 0 Then
                                 For Each MyUniqueName2 As String In MyUniqueNames2
                                     If Not String.IsNullOrEmpty(MyUniqueName2) Then
-                                        If MySender.PivotMeasures.Find(MyUniqueName2) IsNot Nothing Then
-                                            MyPivotMeasures2.Add(MySender.PivotMeasures.Find(MyUniqueName2))
+                                        If MySender.PivotData.PivotMeasures.Find(MyUniqueName2) IsNot Nothing Then
+                                            MyPivotMeasures2.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName2))
                                         End If
                                     End If
                                 Next
@@ -272,11 +272,11 @@ Namespace Global.Cydalio.ClearView
                         Exit Sub
                     End If
 
-                    If MySender.PivotMeasures Is Nothing Then
+                    If MySender.PivotData.PivotMeasures Is Nothing Then
                         Exit Sub
                     End If
 
-                    If MySender.PivotMeasures.Count <= 0 Then
+                    If MySender.PivotData.PivotMeasures.Count <= 0 Then
                         Exit Sub
                     End If
 
@@ -303,7 +303,7 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     MyPivotMeasures3D = New PivotMeasures
-                    MyPivotMeasure3D = CType(MySender.PivotMeasures.Find(MyPivotGraph3DQuery.UniqueName), PivotMeasure)
+                    MyPivotMeasure3D = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraph3DQuery.UniqueName), PivotMeasure)
 
                     ' Unlike the 2D path, a directly found measure is not put into the list. It is
                     ' passed to its own CreateGraph3D overload below, and there is no second
@@ -314,8 +314,8 @@ Namespace Global.Cydalio.ClearView
                         If MyUniqueNames3D IsNot Nothing AndAlso MyUniqueNames3D.Length > 0 Then
                             For Each MyUniqueName3D As String In MyUniqueNames3D
                                 If Not String.IsNullOrEmpty(MyUniqueName3D) Then
-                                    If MySender.PivotMeasures.Find(MyUniqueName3D) IsNot Nothing Then
-                                        MyPivotMeasures3D.Add(MySender.PivotMeasures.Find(MyUniqueName3D))
+                                    If MySender.PivotData.PivotMeasures.Find(MyUniqueName3D) IsNot Nothing Then
+                                        MyPivotMeasures3D.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName3D))
                                     End If
                                 End If
                             Next
@@ -563,7 +563,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Select
                     End If
 
-                    If MySender.PivotMeasures IsNot Nothing Then
+                    If MySender.PivotData.PivotMeasures IsNot Nothing Then
                         ExploreMeasure(CType(MyData, PivotMeasure))
                     End If
 
@@ -614,7 +614,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Select
                     End If
 
-                    If MySender.PivotMeasures IsNot Nothing Then
+                    If MySender.PivotData.PivotMeasures IsNot Nothing Then
                         ExploreMeasure(CType(MyData, PivotMeasure))
                     End If
 
@@ -629,7 +629,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Select
                     End If
 
-                    If MySender.PivotMeasures IsNot Nothing Then
+                    If MySender.PivotData.PivotMeasures IsNot Nothing Then
                         ExploreMeasure(CType(MyData, PivotMeasure))
                     End If
 
@@ -650,7 +650,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Select
                     End If
 
-                    If MySender.PivotMeasures IsNot Nothing Then
+                    If MySender.PivotData.PivotMeasures IsNot Nothing Then
                         ExploreMeasure(CType(MyData, PivotMeasure))
                     End If
 
