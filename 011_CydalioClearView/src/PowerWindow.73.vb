@@ -278,7 +278,7 @@ Partial Public Class PowerWindow
 
                             ' The cascade is taken from Me.CurrentPanel, not from the panel that
                             ' raised the event.
-                            aCVDocumentSheetPanels = objActiveSheet.GetCascadePanels(Me.CurrentPanel)
+                            aCVDocumentSheetPanels = objActiveSheet.NextCascadePanels(Me.CurrentPanel)
                             ' Exit Sub here skips the later passes too.
                             If aCVDocumentSheetPanels Is Nothing Then Exit Sub
 

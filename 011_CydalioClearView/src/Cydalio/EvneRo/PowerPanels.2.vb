@@ -379,7 +379,7 @@ Namespace Global.Cydalio.ClearView
 
                                 ' The linked panels come from CurrentPanel, not from the panel
                                 ' that raised the event.
-                                Dim MyCascadePanels As CascadePanels = CType(MyReportSheet.GetCascadePanels(CurrentPanel), CascadePanels)
+                                Dim MyCascadePanels As CascadePanels = CType(MyReportSheet.NextCascadePanels(CurrentPanel), CascadePanels)
 
                                 If MyCascadePanels Is Nothing Then
                                     Exit Sub
@@ -426,7 +426,7 @@ Namespace Global.Cydalio.ClearView
                                     Exit Try
                                 End If
 
-                                Dim MyCascadePanels As CascadePanels = CType(MyReportSheet.GetCascadePanels(CurrentPanel), CascadePanels)
+                                Dim MyCascadePanels As CascadePanels = CType(MyReportSheet.NextCascadePanels(CurrentPanel), CascadePanels)
 
                                 If MyCascadePanels Is Nothing Then
                                     Exit Sub
