@@ -55,17 +55,17 @@ Partial Public Class AdomdCube
       Member.Name = Result.Name
       Member.Caption = Result.Caption
 
-      With Member.Level
+      With Member.MemberProperties
         ' ChildCount is a Long, so CInt throws an OverflowException above Integer.MaxValue.
-        .Custom("ChildCount", GetType(Integer)) = CInt(Result.ChildCount)
+        .Add("ChildCount", GetType(Integer), CInt(Result.ChildCount))
 
         ' Make the default member IsDefault property match the one from the cube
         ' This is a temporary capability in the absence of a default member caching functionality
         IsValid = Member.UniqueName = Level.Hierarchy.DefaultMember
         If IsValid Then
-          .Custom("IsDefault", GetType(Boolean)) = True
+          .Add("IsDefault", GetType(Boolean), True)
         Else
-          .Custom("IsDefault", GetType(Boolean)) = False
+          .Add("IsDefault", GetType(Boolean), False)
         End If
       End With
     End If

@@ -31,13 +31,15 @@ Public Class AdomdConnectorTests
     End Sub
 
     <Fact>
-    Public Sub AMembersChildrenComeWithTheirLevelsProperties()
+    Public Sub AMemberLookedUpByNameCountsAndListsItsChildrenWithTheirLevelsProperties()
         Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
         Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
         MyServer.Connect(MyError)
         Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
 
-        Dim MyChildren As Members = MyCube.Members(MyCube.MemberFromUniqueName("[Product].[Product].[Category].&[Bikes]"))
+        Dim MyBikes As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName("[Product].[Product].[Category].&[Bikes]")
+        Assert.Equal(2L, MyBikes.ChildCount)
+        Dim MyChildren As Members = MyCube.Members(MyBikes)
         Assert.Equal({"Mountain-100", "Road-200"}, MyChildren.Select(Function(M) M.Caption).ToArray())
         Assert.Equal({"Silver", "Red"}, MyChildren.Select(Function(M) M.CustomMemberProperties.Single(Function(P) P.Name = "Color").Value.ToString()).ToArray())
     End Sub
