@@ -555,6 +555,18 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Get
         End Property
 
+        ''' <summary>The member's name, which identifies it within its level.</summary>
+        Public ReadOnly Property ID As String
+            Get
+                Return Name
+            End Get
+        End Property
+
+        ''' <summary>The key that finds the member in a query: its unique name.</summary>
+        Public Function getKey() As String
+            Return UniqueName
+        End Function
+
         Public ReadOnly Property Parent As Member
             Get
                 Return ParentMember
