@@ -45,5 +45,14 @@ Namespace Constants
         Icelandic
         Turkish
         Arabic
+        Danish = Denmark
+        Dutch = Dutch_Netherlands
+        DutchBelgium = Dutch_Belgium
+        Malay = Malay_Malaysia
+        English_Malaysian = Malay_Brunei
+        Norwegian = Norwegian_Bokmal
+        PortugueseBrazil = Portuguese_Brazil
+        PortuguesePortugal = Portuguese_Portugal
+        SpanishSpain = Spanish
     End Enum
 End Namespace

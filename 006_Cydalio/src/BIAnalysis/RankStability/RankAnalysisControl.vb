@@ -426,7 +426,7 @@ Public Class RankAnalysisControl
         End If
         If Me.MSMembers.Count > 0 Then
             Dim MyRelativePoint As Point
-            Dim e_Bound As Rectangle
+            Dim e_Bound As RectangleF
             myfound = False
             MyMember = Nothing
             ' MyMember keeps the last item when nothing matches, so the flag decides the hit, not
