@@ -406,4 +406,13 @@ Public Class CVPageSettings
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The report page settings to keep: setting it saves them to the user settings.
+    ''' </summary>
+    Public WriteOnly Property ReportSettings() As CVPageSettings
+        Set(ByVal value As CVPageSettings)
+            Me.SaveSettings(value)
+        End Set
+    End Property
+
 End Class

@@ -555,7 +555,7 @@ Partial Public Class FilterSource
             ' Example: index 27 gives boundary 1 and remainder 1, so the prefix is "A" and the
             ' column shows "AA". Index 52 gives boundary 2 and remainder 0, so the prefix steps
             ' back to "A" and the caller appends "Z", giving "AZ". Index 53 gives "BA".
-            MyBoundary = CInt(Math.Floor(MyIndex / 26))
+            MyBoundary = CInt(System.Math.Floor(MyIndex / 26))
             ' From index 702 the boundary exceeds 26 and the prefix is empty. DisplayGridNumbers
             ' then falls back to "C" plus the number, for example "C702".
             IsValid = MyBoundary <= 26

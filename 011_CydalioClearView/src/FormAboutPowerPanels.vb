@@ -143,4 +143,12 @@ Public Class FormAboutPowerPanels
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Opens the dialog over the window that asks for it.
+    ''' </summary>
+    Friend Sub Initialise(ByVal MyOwner As Form)
+        Me.Owner = MyOwner
+        Me.StartPosition = FormStartPosition.CenterParent
+    End Sub
 End Class

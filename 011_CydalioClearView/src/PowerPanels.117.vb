@@ -11,22 +11,15 @@ Partial Public Class PowerPanels
 
 #Region "Object Explorer"
 
-    Private Sub ObjectExplorer_SelectedPanelChanged(ByVal sender As Object, ByVal e As EventArgs)
+    ''' <summary>
+    ''' The explorers' tab images: blank placeholders, the art is not shipped.
+    ''' </summary>
+    Private ReadOnly FilterImage As Image = New Bitmap(16, 16), ConditionalImage As Image = New Bitmap(16, 16),
+        SegmentationImage As Image = New Bitmap(16, 16), DistributionImage As Image = New Bitmap(16, 16),
+        CommentImage As Image = New Bitmap(16, 16), Graph2DStylesImage As Image = New Bitmap(16, 16),
+        Graph3DStylesImage As Image = New Bitmap(16, 16), RankTrendImage As Image = New Bitmap(16, 16),
+        SnapshotImage As Image = New Bitmap(16, 16)
 
-        ' Select Case True runs only the first case whose test is true. A selected panel that is
-        ' none of these three leaves the collapsed-bar caption as it was.
-        Select Case True
-            Case DBObjectExplorer.SelectedPanel Is ObjectExplorerPanel
-                ' Each branch reloads only the collapsed-bar caption, so it names the panel that
-                ' is now selected.
-                DBObjectExplorer.Strings.Load(New String() {"NavBarCollapsedBarText:" & My.Resources.ObjectExplorerText})
-            Case DBObjectExplorer.SelectedPanel Is SourceDataPanel
-                DBObjectExplorer.Strings.Load(New String() {"NavBarCollapsedBarText:" & My.Resources.SourceDataText})
-            Case DBObjectExplorer.SelectedPanel Is StylesPanel
-                DBObjectExplorer.Strings.Load(New String() {"NavBarCollapsedBarText:" & My.Resources.StylesText})
-        End Select
-
-    End Sub
 
     ReadOnly Property CubeObjectsExplorer As CubeObjectsExplorer Implements IExplorers.CubeObjectsExplorer
         Get

@@ -299,4 +299,49 @@ ExitProcess:
         End Get
     End Property
 #End Region
+
+#Region "Shown/Closing steps"
+    ''' <summary>
+    ''' The navigation bar opens on the solutions panel when nothing is selected yet.
+    ''' </summary>
+    Private Sub OnSuitePanelOptions()
+        If Me.ObjectExplorer.SelectedPanel Is Nothing Then Me.ObjectExplorer.SelectedPanel = Me.C1PanelSolutions
+    End Sub
+
+    ''' <summary>
+    ''' Ends every repository session, so each repository asks for its login again; MyRefresh
+    ''' redraws the repository explorer.
+    ''' </summary>
+    Private Sub PerformLogout(ByVal MyRefresh As Boolean)
+        For Each MyRepository As Global.PowerPanels.Repositories.PowerPanelsRepository In Me.SolutionClient.PowerPanelsRepositories
+            MyRepository.Disconnect()
+        Next
+        If MyRefresh AndAlso Me.RepositoriesSource IsNot Nothing Then Me.RepositoriesSource.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the user's settings (recent documents, page layout) for the next start.
+    ''' </summary>
+    Private Sub OnMeSavingPerspectives()
+        My.Settings.Save()
+    End Sub
+
+    ''' <summary>
+    ''' Closes the SQL editors, each with its SQL tree view and server connection.
+    ''' </summary>
+    Private Sub OnClosingSQLTreeView()
+        For Each MyEditor As PowerSQLEditor In Application.OpenForms.OfType(Of PowerSQLEditor)().ToList()
+            MyEditor.Close()
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The page layout as the ribbon shows it (GetCVPageSettings), kept on closing.
+    ''' </summary>
+    Friend ReadOnly Property ReportSettings() As CVPageSettings
+        Get
+            Return Me.GetCVPageSettings()
+        End Get
+    End Property
+#End Region
 End Class

@@ -75,7 +75,7 @@ Partial Public Class PowerPanels
             ' Names longer than 35 characters are cut to their first 35 plus "...". A 40-character
             ' name shows as 38 characters; a name of exactly 35 is shown whole.
             If activeDoc.SolutionFile.Name.Length > 35 Then
-                Me.DocumentLabel.Text = activeDoc.SolutionFile.Name.Substring(0, Math.Min(35, activeDoc.SolutionFile.Name.Length)) + "..."
+                Me.DocumentLabel.Text = activeDoc.SolutionFile.Name.Substring(0, System.Math.Min(35, activeDoc.SolutionFile.Name.Length)) + "..."
             Else
                 Me.DocumentLabel.Text = activeDoc.SolutionFile.Name
             End If

@@ -26,35 +26,35 @@ Partial Public Class PowerPanels
         ' surfaces an error.
         Try
             Select Case True
-                Case MySender Is RBHelp : Process.Start("http://www.product-site.example")
-                Case MySender Is RBFAQ : Process.Start("http://www.product-site.example/support/faq")
-                Case MySender Is RBServices : Process.Start("http://www.product-site.example/support")
-                Case MySender Is RBVideos : Process.Start("http://www.product-site.example/support/videos")
-                Case MySender Is RBPictures : Process.Start("http://www.product-site.example/support/pictures")
-                Case MySender Is RBAbout
+                Case MySender Is RBHelpPowerPanelsOnWeb : Process.Start("http://www.product-site.example")
+                Case MySender Is RBHelpFAQ : Process.Start("http://www.product-site.example/support/faq")
+                Case MySender Is RBHelpSupport : Process.Start("http://www.product-site.example/support")
+                Case MySender Is RBHelpVideos : Process.Start("http://www.product-site.example/support/videos")
+                Case MySender Is RBHelpPictures : Process.Start("http://www.product-site.example/support/pictures")
+                Case MySender Is RBHelpAbout
                     Dim Response As Boolean = False
                     ' The dialog is disposed at End Using, so its result is copied into Response
                     ' first and read only after disposal.
-                    Using About As New FormAboutPowerPanels(mPowerPanel)
+                    Using About As New FormAboutPowerPanels(Me.ColorSchema)
                         About.Initialise(Me)
                         Response = About.ShowDialog()
                     End Using
                     If Response Then
-                        CustomConfiguration.EnableTelerikAutomation(Me.Liscence, Not CustomConfiguration.RegistrationPortable)
+                        CustomConfiguration.EnableTelerikAutomation(Me.mvarLicense, Not CustomConfiguration.RegistrationPortable)
                         ' Visibility is set on every confirmed close, so the label follows the
                         ' current licence either way.
-                        If CustomConfiguration.RegistrationITS2011(Me.Liscence) Then
-                            Me.LRegistration.Visible = True
+                        If CustomConfiguration.RegistrationITS2011(Me.mvarLicense) Then
+                            Me.RLActivation.Visible = True
                             Dim MyKeyData As KeyActivationData
                             MyKeyData = CType(KeyActivationData.GetKeyActivation, KeyActivationData)
                             ' When no activation data is returned, the date label keeps its
                             ' previous text.
                             If Not MyKeyData Is Nothing Then
                                 Dim MyLeft As Integer = (Now.Date.Subtract(MyKeyData.RegistrationDate)).Days
-                                Me.RlRegDate.Text = MyLeft.ToString & " days left"
+                                Me.RLActivation.Text = MyLeft.ToString & " days left"
                             End If
                         Else
-                            Me.LRegistration.Visible = False
+                            Me.RLActivation.Visible = False
                         End If
                     End If
             End Select

@@ -95,7 +95,7 @@ Partial Public Class PowerPanels
         ' its first 20 characters plus "...". The menu entry below keeps the full caption.
         If Len(MyLabelRibbonLabel) > 20 Then
 
-            RSBDistributionSelected.Text = MyLabelRibbonLabel.Substring(0, Math.Min(20, Len(MyLabelRibbonLabel))) & "..."
+            RSBDistributionSelected.Text = MyLabelRibbonLabel.Substring(0, System.Math.Min(20, Len(MyLabelRibbonLabel))) & "..."
 
         Else
 

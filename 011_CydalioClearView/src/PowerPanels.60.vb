@@ -31,7 +31,7 @@ Partial Public Class PowerPanels
         Get
             If mvarCVPageSettings Is Nothing Then
                 mvarCVPageSettings = New CVPageSettings
-                mvarCVPageSettings.Initialise()
+                mvarCVPageSettings.InitialisefromSettings()
             End If
             Return mvarCVPageSettings
         End Get
@@ -48,7 +48,7 @@ Partial Public Class PowerPanels
 
             With objCVPageSettings
 
-                .Landscape = Me.rbLandscape.Checked
+                .Landscape = Me.RBLandscape.Pressed
                 ' Paper size has no control on this panel, so it is carried over from the cached
                 ' settings.
                 .PaperSize = Me.CVPageSettings.PaperSize
@@ -56,93 +56,93 @@ Partial Public Class PowerPanels
                 ' A negative value skips the margin and leaves whatever the new object starts
                 ' with. Each margin is stored twice: in printer units for the page, and as the raw
                 ' control value.
-                If Me.numMarginTop.Value >= 0 Then
-                    .PageMargins.Top = Me.ToPrinterUnits(CDbl(Me.numMarginTop.Value))
-                    .MarginTop = CSng(Me.numMarginTop.Value)
+                If Me.RNBMarginsTop.Value >= 0 Then
+                    .Margins.Top = Me.ToPrinterUnits(CDbl(Me.RNBMarginsTop.Value))
+                    .MarginTop = CSng(Me.RNBMarginsTop.Value)
                 End If
 
-                If Me.numMarginBottom.Value >= 0 Then
-                    .PageMargins.Bottom = Me.ToPrinterUnits(CDbl(Me.numMarginBottom.Value))
-                    .MarginBottom = CSng(Me.numMarginBottom.Value)
+                If Me.RNBMarginsBottom.Value >= 0 Then
+                    .Margins.Bottom = Me.ToPrinterUnits(CDbl(Me.RNBMarginsBottom.Value))
+                    .MarginBottom = CSng(Me.RNBMarginsBottom.Value)
                 End If
 
-                If Me.numMarginLeft.Value >= 0 Then
-                    .PageMargins.Left = Me.ToPrinterUnits(CDbl(Me.numMarginLeft.Value))
-                    .MarginLeft = CSng(Me.numMarginLeft.Value)
+                If Me.RNBMarginsLeft.Value >= 0 Then
+                    .Margins.Left = Me.ToPrinterUnits(CDbl(Me.RNBMarginsLeft.Value))
+                    .MarginLeft = CSng(Me.RNBMarginsLeft.Value)
                 End If
 
-                If Me.numMarginRight.Value >= 0 Then
-                    .PageMargins.Right = Me.ToPrinterUnits(CDbl(Me.numMarginRight.Value))
-                    .MarginRight = CSng(Me.numMarginRight.Value)
+                If Me.RNBMarginsRight.Value >= 0 Then
+                    .Margins.Right = Me.ToPrinterUnits(CDbl(Me.RNBMarginsRight.Value))
+                    .MarginRight = CSng(Me.RNBMarginsRight.Value)
                 End If
 
-                .HeaderText = Me.txtHeader.Text
-                .FooterText = Me.txtFooter.Text
-                .HeaderColor = Me.cpHeaderColor.Color
-                .FooterColor = Me.cpFooterColor.Color
+                .HeaderText = Me.RTBPrintHeader.Text
+                .FooterText = Me.RTBPrintFooter.Text
+                .HeaderColor = Me.RCPHeaderColor.Color
+                .FooterColor = Me.RCPFooterColor.Color
 
                 ' If none of the options is checked, HeaderAlign keeps the value the new object
                 ' starts with. The same applies to the footer alignment.
                 Select Case True
-                    Case Me.rbHeaderLeft.Checked
-                        .HeaderAlign = AlignHorzEnum.Left
-                    Case Me.rbHeaderCenter.Checked
-                        .HeaderAlign = AlignHorzEnum.Center
-                    Case Me.rbHeaderRight.Checked
-                        .HeaderAlign = AlignHorzEnum.Right
+                    Case Me.RTBPrintHeaderNear.Pressed
+                        .HeaderAlignment = C1.C1Preview.AlignHorzEnum.Left
+                    Case Me.RTBPrintHeaderCenter.Pressed
+                        .HeaderAlignment = C1.C1Preview.AlignHorzEnum.Center
+                    Case Me.RTBPrintHeaderFar.Pressed
+                        .HeaderAlignment = C1.C1Preview.AlignHorzEnum.Right
                 End Select
 
                 Select Case True
-                    Case Me.rbFooterLeft.Checked
-                        .FooterAlign = AlignHorzEnum.Left
-                    Case Me.rbFooterCenter.Checked
-                        .FooterAlign = AlignHorzEnum.Center
-                    Case Me.rbFooterRight.Checked
-                        .FooterAlign = AlignHorzEnum.Right
+                    Case Me.RTBPrintFooterNear.Pressed
+                        .FooterAlignment = C1.C1Preview.AlignHorzEnum.Left
+                    Case Me.RTBPrintFooterCenter.Pressed
+                        .FooterAlignment = C1.C1Preview.AlignHorzEnum.Center
+                    Case Me.RTBPrintFooterFar.Pressed
+                        .FooterAlignment = C1.C1Preview.AlignHorzEnum.Right
                 End Select
 
                 ' Select Case True takes the first branch whose condition holds, so the
                 ' three-style case must stay above the two-style cases, and those above the
                 ' single-style cases. Otherwise a combined selection would lose a style.
                 Select Case True
-                    Case Me.chkHeaderBold.Checked AndAlso Me.chkHeaderItalic.Checked AndAlso Me.chkUnderline.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkHeaderBold.Checked AndAlso Me.chkHeaderItalic.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
-                    Case Me.chkHeaderBold.Checked AndAlso Me.chkUnderline.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkHeaderItalic.Checked AndAlso Me.chkUnderline.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkHeaderBold.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Bold, GraphicsUnit.Point)
-                    Case Me.chkHeaderItalic.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Italic, GraphicsUnit.Point)
-                    Case Me.chkUnderline.Checked
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderBold.Pressed AndAlso Me.RTBPrintHeaderItalic.Pressed AndAlso Me.RTBPrintHeaderUnderline.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderBold.Pressed AndAlso Me.RTBPrintHeaderItalic.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderBold.Pressed AndAlso Me.RTBPrintHeaderUnderline.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Bold Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderItalic.Pressed AndAlso Me.RTBPrintHeaderUnderline.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderBold.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Bold, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderItalic.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Italic, GraphicsUnit.Point)
+                    Case Me.RTBPrintHeaderUnderline.Pressed
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), FontStyle.Underline, GraphicsUnit.Point)
                     Case Else
                         ' Plain style. The size is in points because of GraphicsUnit.Point.
-                        .HeaderFont = New Font(DirectCast(Me.cboHeaderFontName.SelectedItem, String), CSng(Me.cboHeaderFontSize.SelectedItem), GraphicsUnit.Point)
+                        .HeaderFont = New Font(Me.RFCHeaderFont.Text, CSng(Me.RFCHeaderFontSize.Text), GraphicsUnit.Point)
                 End Select
 
                 ' Same ordering rule as the header font: the most combined styles are tested
                 ' first.
                 Select Case True
-                    Case Me.chkFooterBold.Checked AndAlso Me.chkFooterItalic.Checked AndAlso Me.chkUnderline.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkFooterBold.Checked AndAlso Me.chkFooterItalic.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
-                    Case Me.chkFooterBold.Checked AndAlso Me.chkUnderline.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Bold Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkFooterItalic.Checked AndAlso Me.chkUnderline.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
-                    Case Me.chkFooterBold.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Bold, GraphicsUnit.Point)
-                    Case Me.chkFooterItalic.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Italic, GraphicsUnit.Point)
-                    Case Me.chkUnderline.Checked
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterBold.Pressed AndAlso Me.RTBPrintFooterItalic.Pressed AndAlso Me.RTBPrintFooterUnderline.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterBold.Pressed AndAlso Me.RTBPrintFooterItalic.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterBold.Pressed AndAlso Me.RTBPrintFooterUnderline.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Bold Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterItalic.Pressed AndAlso Me.RTBPrintFooterUnderline.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterBold.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Bold, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterItalic.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Italic, GraphicsUnit.Point)
+                    Case Me.RTBPrintFooterUnderline.Pressed
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), FontStyle.Underline, GraphicsUnit.Point)
                     Case Else
-                        .FooterFont = New Font(DirectCast(Me.cboFooterFontName.SelectedItem, String), CSng(Me.cboFooterFontSize.SelectedItem), GraphicsUnit.Point)
+                        .FooterFont = New Font(Me.RFCFooterFont.Text, CSng(Me.RFCFooterFontSize.Text), GraphicsUnit.Point)
                 End Select
 
             End With
@@ -164,4 +164,13 @@ Partial Public Class PowerPanels
         ShowPrintActions()
     End Sub
 
+    ''' <summary>
+    ''' Offers the print menu's actions (print, preview, page setup, print document) once a
+    ''' document has been printed.
+    ''' </summary>
+    Private Sub ShowPrintActions()
+        For Each MyItem As C1.Win.C1Ribbon.RibbonItem In Me.RMPrint.Items
+            MyItem.Visible = True
+        Next
+    End Sub
 End Class

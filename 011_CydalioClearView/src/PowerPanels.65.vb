@@ -22,7 +22,7 @@ Partial Public Class PowerPanels
 #Region " Page Setup "
 
 	''' <summary>
-	''' Pushes the ribbon margins into MyPageSettings, shows the dialog on a copy, then syncs
+	''' Pushes the ribbon margins into CVPageSettings, shows the dialog on a copy, then syncs
 	''' margins and orientation buttons back from it.
 	''' </summary>
 	Private Sub OnMenuPageSetup(ByVal MySender As Object, ByVal e As EventArgs)
@@ -37,24 +37,24 @@ Partial Public Class PowerPanels
 
 				Dim PageSetupResult As System.Windows.Forms.DialogResult
 
-				' A negative box value is skipped, so the margin already in MyPageSettings is
+				' A negative box value is skipped, so the margin already in CVPageSettings is
 				' kept for that side.
 				If RNBMarginsTop.Value >= 0 Then
-					MyPageSettings.Margins.Top = ToPrinterUnits(CSng(RNBMarginsTop.Value))
+					Me.CVPageSettings.Margins.Top = ToPrinterUnits(CSng(RNBMarginsTop.Value))
 				End If
 				If RNBMarginsBottom.Value >= 0 Then
-					MyPageSettings.Margins.Bottom = ToPrinterUnits(CSng(RNBMarginsBottom.Value))
+					Me.CVPageSettings.Margins.Bottom = ToPrinterUnits(CSng(RNBMarginsBottom.Value))
 				End If
 				If RNBMarginsLeft.Value >= 0 Then
-					MyPageSettings.Margins.Left = ToPrinterUnits(CSng(RNBMarginsLeft.Value))
+					Me.CVPageSettings.Margins.Left = ToPrinterUnits(CSng(RNBMarginsLeft.Value))
 				End If
 				If RNBMarginsRight.Value >= 0 Then
-					MyPageSettings.Margins.Right = ToPrinterUnits(CSng(RNBMarginsRight.Value))
+					Me.CVPageSettings.Margins.Right = ToPrinterUnits(CSng(RNBMarginsRight.Value))
 				End If
 
-				' The dialog edits a clone, so Cancel leaves MyPageSettings as the ribbon
+				' The dialog edits a clone, so Cancel leaves CVPageSettings as the ribbon
 				' boxes set it, and values are copied back only on OK.
-				CreatePageSetup.PageSettings = CType(MyPageSettings.Clone, PageSettings)
+				CreatePageSetup.PageSettings = CType(Me.CVPageSettings.Clone, PageSettings)
 
 				' Store What we get from the dialog box
 				' Lets your setting be displayed when setting is changed.
@@ -64,23 +64,23 @@ Partial Public Class PowerPanels
 
 					' Only orientation and the four margins are taken from the dialog; any
 					' other choice made there is not kept.
-					MyPageSettings.Landscape = CreatePageSetup.PageSettings.Landscape
-					MyPageSettings.Margins.Top = CreatePageSetup.PageSettings.Margins.Top
-					MyPageSettings.Margins.Bottom = CreatePageSetup.PageSettings.Margins.Bottom
-					MyPageSettings.Margins.Left = CreatePageSetup.PageSettings.Margins.Left
-					MyPageSettings.Margins.Right = CreatePageSetup.PageSettings.Margins.Right
+					Me.CVPageSettings.Landscape = CreatePageSetup.PageSettings.Landscape
+					Me.CVPageSettings.Margins.Top = CreatePageSetup.PageSettings.Margins.Top
+					Me.CVPageSettings.Margins.Bottom = CreatePageSetup.PageSettings.Margins.Bottom
+					Me.CVPageSettings.Margins.Left = CreatePageSetup.PageSettings.Margins.Left
+					Me.CVPageSettings.Margins.Right = CreatePageSetup.PageSettings.Margins.Right
 
 					' The boxes are refilled through FromPrinterUnits, matching the
 					' ToPrinterUnits used when they were read above.
-					RNBMarginsTop.Value = FromPrinterUnits(MyPageSettings.Margins.Top)
-					RNBMarginsBottom.Value = FromPrinterUnits(MyPageSettings.Margins.Bottom)
-					RNBMarginsLeft.Value = FromPrinterUnits(MyPageSettings.Margins.Left)
-					RNBMarginsRight.Value = FromPrinterUnits(MyPageSettings.Margins.Right)
+					RNBMarginsTop.Value = FromPrinterUnits(Me.CVPageSettings.Margins.Top)
+					RNBMarginsBottom.Value = FromPrinterUnits(Me.CVPageSettings.Margins.Bottom)
+					RNBMarginsLeft.Value = FromPrinterUnits(Me.CVPageSettings.Margins.Left)
+					RNBMarginsRight.Value = FromPrinterUnits(Me.CVPageSettings.Margins.Right)
 
 					' Both buttons come from the one Landscape flag, so exactly one of them
 					' ends up pressed.
-					RTBPrintPortrait.Pressed = Not MyPageSettings.Landscape
-					RTBPrintLandscape.Pressed = MyPageSettings.Landscape
+					RBPortrait.Pressed = Not Me.CVPageSettings.Landscape
+					RBLandscape.Pressed = Me.CVPageSettings.Landscape
 
 				End If
 
@@ -104,4 +104,17 @@ Partial Public Class PowerPanels
 
 #End Region
 
+	''' <summary>
+	''' A margin box value, in millimetres, as hundredths of an inch (the unit of Margins).
+	''' </summary>
+	Private Function ToPrinterUnits(ByVal MyValue As Double) As Integer
+		Return PrinterUnitConvert.Convert(CInt(System.Math.Round(MyValue * 10)), PrinterUnit.TenthsOfAMillimeter, PrinterUnit.Display)
+	End Function
+
+	''' <summary>
+	''' Hundredths of an inch back to millimetres for the margin boxes.
+	''' </summary>
+	Private Function FromPrinterUnits(ByVal MyValue As Integer) As Decimal
+		Return CDec(PrinterUnitConvert.Convert(MyValue, PrinterUnit.Display, PrinterUnit.TenthsOfAMillimeter)) / 10D
+	End Function
 End Class

@@ -39,13 +39,13 @@ Partial Public Class PowerPanels
         Dim MenuRemoveButton As CVRibbonButton
         Dim MenuDropDown As RibbonSplitButton
         '//
-        Me.RibbonGroupReportFilters.Items.Clear()
+        Me.RGReportFilters.Items.Clear()
         '//
         myDocument = Me.CurrentDocument
         ' The group is already cleared here, so with no document it stays empty.
         If myDocument Is Nothing Then Exit Sub
         ' A Nothing value passes through CType as Nothing and is caught by the check below.
-        ParseTree = CType(myDocument.ReportFilters, ParserFilterMembers)
+        ParseTree = CType(myDocument, CVMultiReport).GetReportFilters()
         '//
         If ParseTree Is Nothing OrElse ParseTree.Count <= 0 Then Exit Sub
         '//
@@ -83,7 +83,7 @@ Partial Public Class PowerPanels
             MenuDropDown.ToolTip = MenuDropDown.ToolTip
             ' A 25-character caption shows its first 20 characters plus "...", 23 in all.
             If FilterCaption.Length > 20 Then
-                MenuDropDown.Text = FilterCaption.Substring(0, Math.Min(20, FilterCaption.Length)) & "..."
+                MenuDropDown.Text = FilterCaption.Substring(0, System.Math.Min(20, FilterCaption.Length)) & "..."
             End If
             '//
             MenuButton.SmallImage = Me.ImageList16.Images(45)
@@ -110,10 +110,10 @@ Partial Public Class PowerPanels
             MenuDropDown.Items.Add(MenuRemoveButton)
             MenuDropDown.Tag = myReportFilter
             '//
-            If Me.RibbonGroupReportFilters.Items.Count > 0 Then
-                Me.RibbonGroupReportFilters.Items.Add(New RibbonSeparator)
+            If Me.RGReportFilters.Items.Count > 0 Then
+                Me.RGReportFilters.Items.Add(New RibbonSeparator)
             End If
-            Me.RibbonGroupReportFilters.Items.Add(MenuDropDown)
+            Me.RGReportFilters.Items.Add(MenuDropDown)
             '//
         Next
         '//
@@ -129,8 +129,6 @@ Partial Public Class PowerPanels
         Dim MenuButton As RibbonButton
         Dim MenuDropDown As RibbonSplitButton
         '//
-        Dim UniqueName As String
-        '//
         If MySender Is Nothing Then Exit Sub
         '//
         myDocument = Me.CurrentDocument
@@ -142,13 +140,11 @@ Partial Public Class PowerPanels
             Case MySender.GetType Is GetType(RibbonButton)
                 MenuButton = CType(MySender, RibbonButton)
                 If MenuButton.Tag Is Nothing Then Exit Sub
-                UniqueName = CStr(MenuButton.Tag)
-                Call myDocument.ReplaceReportFilter(UniqueName)
+                Call CType(myDocument, CVMultiReport).OnReplaceReportFilter(MenuButton.Tag)
             Case MySender.GetType Is GetType(RibbonSplitButton)
                 MenuDropDown = CType(MySender, RibbonSplitButton)
                 If MenuDropDown.Tag Is Nothing Then Exit Sub
-                UniqueName = CStr(MenuDropDown.Tag)
-                Call myDocument.ReplaceReportFilter(UniqueName)
+                Call CType(myDocument, CVMultiReport).OnReplaceReportFilter(MenuDropDown.Tag)
         End Select
         '//
     End Sub
@@ -161,7 +157,6 @@ Partial Public Class PowerPanels
         Dim myDocument As IBaseDocument
         '//
         Dim MenuButton As RibbonButton
-        Dim UniqueName As String
         '//
         If MySender Is Nothing Then Exit Sub
         '//
@@ -172,8 +167,7 @@ Partial Public Class PowerPanels
         '//
         MenuButton = CType(MySender, RibbonButton)
         If MenuButton.Tag Is Nothing Then Exit Sub
-        UniqueName = CStr(MenuButton.Tag)
-        Call myDocument.RemoveReportFilter(UniqueName)
+        Call CType(myDocument, CVMultiReport).OnRemoveReportFilter(MenuButton.Tag)
         '//
     End Sub
 

@@ -107,7 +107,7 @@ Partial Public Class PowerPanels
 
                 ' Keeps the first 20 characters and appends "...", so a 25-character caption shows
                 ' as 23 characters. Captions of 20 characters or fewer are shown whole.
-                MySplitButtonSubcube.Text = MyHierarchyLevel.Substring(0, Math.Min(20, Len(MyHierarchyLevel))) & "..."
+                MySplitButtonSubcube.Text = MyHierarchyLevel.Substring(0, System.Math.Min(20, Len(MyHierarchyLevel))) & "..."
 
             End If
 

@@ -139,7 +139,7 @@ Partial Public Class PowerPanels
         ' A caption is cut to its first 20 characters plus "...". For example, a 25-character
         ' caption shows as 23 characters. The tooltip still shows the full caption.
         If HierarchyCaption.Length > 20 Then
-            NewRibbonSplitButton.Text = HierarchyCaption.Substring(0, Math.Min(20, HierarchyCaption.Length)) & "..."
+            NewRibbonSplitButton.Text = HierarchyCaption.Substring(0, System.Math.Min(20, HierarchyCaption.Length)) & "..."
         Else
             NewRibbonSplitButton.Text = HierarchyCaption
         End If

@@ -90,13 +90,13 @@ Partial Public Class PowerPanels
                 ' Names longer than 35 characters keep the first 35 plus "...", so a
                 ' 40-character name shows as 38 characters.
                 If MyReport.Name.Length > 35 Then
-                    mySP.ReportText = MyReport.Name.Substring(0, Math.Min(35, MyReport.Name.Length)) & "..."
+                    mySP.ReportText = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
                 Else
                     mySP.ReportText = MyReport.Name
                 End If
             Else
                 If MySolutionFile.Name.Length > 35 Then
-                    mySP.ReportText = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
+                    mySP.ReportText = MySolutionFile.Name.Substring(0, System.Math.Min(35, MySolutionFile.Name.Length)) & "..."
                 Else
                     mySP.ReportText = MySolutionFile.Name
                 End If

@@ -203,7 +203,7 @@ Partial Public Class PowerPanels
                     ' 20 characters and then "...". The menu entries keep the full caption.
                     If .Tag Is Nothing Then
                         If MyText.Length > 20 Then
-                            .Text = MyText.Substring(0, Math.Min(20, MyText.Length)) & "..."
+                            .Text = MyText.Substring(0, System.Math.Min(20, MyText.Length)) & "..."
                         Else
                             .Text = MySegmentationMeasure.Caption
                         End If

@@ -2887,7 +2887,6 @@ Partial Class PowerPanels
         AddHandler Me.RTBFar.Click, AddressOf Me.OnRTBAlignment
         AddHandler Me.RBActivatePowerPanel.Click, AddressOf Me.RBActivatePowerPanel_Click
         AddHandler Me.ObjectExplorer.CollapseButtonClick, AddressOf Me.ObjectExplorer_CollapseButtonClick
-        AddHandler Me.ObjectExplorer.SelectedPanelChanged, AddressOf Me.ObjectExplorer_SelectedPanelChanged
         AddHandler Me.DragDrop, AddressOf Me.OnMeDragDrop
         AddHandler Me.DragOver, AddressOf Me.OnMeDragOver
         AddHandler Me.Shown, AddressOf Me.OnMeShown

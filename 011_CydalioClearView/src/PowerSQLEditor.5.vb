@@ -182,7 +182,7 @@ Partial Public Class PowerSQLEditor
         ' plus "...", 23 in all. The full database stays in Tag.
         myIsValid = (myItemText.Length > 20)
         If (myIsValid) Then
-            Me.RBDropDownDatabase.Text = myItemText.Substring(0, Math.Min(20, myItemText.Length)) & "..."
+            Me.RBDropDownDatabase.Text = myItemText.Substring(0, System.Math.Min(20, myItemText.Length)) & "..."
         Else
             Me.RBDropDownDatabase.Text = myDatabase.Name
         End If

@@ -77,7 +77,7 @@ Partial Public Class PowerWindow
                 ' Names longer than 20 characters are cut. For example, a 25-character name shows
                 ' its first 20 characters plus "...", which is 23 characters in all.
                 If SL.Length > 20 Then
-                    Me.RBPivotStyleMore.ToolTip = SL.Substring(0, Math.Min(20, SL.Length)) & "..."
+                    Me.RBPivotStyleMore.ToolTip = SL.Substring(0, System.Math.Min(20, SL.Length)) & "..."
                 Else
                     Me.RBPivotStyleMore.ToolTip = CustomStyleName
                 End If

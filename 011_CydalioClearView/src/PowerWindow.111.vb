@@ -75,7 +75,7 @@ Partial Public Class PowerWindow
             ' Names over 35 characters keep their first 35 and gain "...". A 40-character name
             ' shows as 38 characters.
             If doc.SolutionFile.Name.Length > 35 Then
-                Me.DocumentLabel.Text = doc.SolutionFile.Name.Substring(0, Math.Min(35, doc.SolutionFile.Name.Length)) & "..."
+                Me.DocumentLabel.Text = doc.SolutionFile.Name.Substring(0, System.Math.Min(35, doc.SolutionFile.Name.Length)) & "..."
             Else
                 Me.DocumentLabel.Text = doc.SolutionFile.Name
             End If

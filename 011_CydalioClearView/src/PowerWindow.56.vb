@@ -196,7 +196,7 @@ Partial Public Class PowerWindow
             ' shows its first 35 characters followed by "...". Len returns 0 for a missing
             ' name, so that case takes the Else branch.
             If Len(MyReport.Name) > 35 Then
-                MyDockMultiReport1.Text = MyReport.Name.Substring(0, Math.Min(35, Len(MyReport.Name))) & "..."
+                MyDockMultiReport1.Text = MyReport.Name.Substring(0, System.Math.Min(35, Len(MyReport.Name))) & "..."
             Else
                 MyDockMultiReport1.Text = MyReport.Name
             End If

@@ -64,7 +64,7 @@ Partial Public Class PowerWindow
 			' Names over 35 characters become their first 35 characters plus "...", so a
 			' 40-character name shows as 38 characters.
 			If MySolutionFile.Name.Length > 35 Then
-				MySingleReport.Text = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
+				MySingleReport.Text = MySolutionFile.Name.Substring(0, System.Math.Min(35, MySolutionFile.Name.Length)) & "..."
 			Else
 				MySingleReport.Text = MySolutionFile.Name
 			End If
@@ -118,7 +118,7 @@ Partial Public Class PowerWindow
 
 		If Not String.IsNullOrEmpty(MyFileName) Then
 			If MyFileName.Length > 35 Then
-				MySingleReport.Text = MyFileName.Substring(0, Math.Min(35, MyFileName.Length)) & "..."
+				MySingleReport.Text = MyFileName.Substring(0, System.Math.Min(35, MyFileName.Length)) & "..."
 			Else
 				MySingleReport.Text = MyFileName
 			End If
@@ -197,13 +197,13 @@ Partial Public Class PowerWindow
 			' only when it is empty.
 			If Not String.IsNullOrEmpty(MyReport.Name) Then
 				If MyReport.Name.Length > 35 Then
-					MySingleReport.Text = MyReport.Name.Substring(0, Math.Min(35, MyReport.Name.Length)) & "..."
+					MySingleReport.Text = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
 				Else
 					MySingleReport.Text = MyReport.Name
 				End If
 			Else
 				If MySolutionFile.Name.Length > 35 Then
-					MySingleReport.Text = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
+					MySingleReport.Text = MySolutionFile.Name.Substring(0, System.Math.Min(35, MySolutionFile.Name.Length)) & "..."
 				Else
 					MySingleReport.Text = MySolutionFile.Name
 				End If

@@ -116,7 +116,7 @@ Partial Public Class PowerWindow
             ' Long names are cut for display only, while ToolTip keeps the full name. For a
             ' 25-character name, the text becomes the first 20 characters plus "...", 23 in all.
             If MyName.Length > 20 Then
-                MyMenu.Text = MyName.Substring(0, Math.Min(20, MyName.Length)) & "..."
+                MyMenu.Text = MyName.Substring(0, System.Math.Min(20, MyName.Length)) & "..."
             End If
 
             MyButton.SmallImage = Me.MenuImages.Images(45)

@@ -124,7 +124,7 @@ Partial Public Class PowerWindow
                 ' Names over 20 characters are cut to their first 20 plus "...", so a 25-character
                 ' name shows 23 characters. Empty names have already become "Unknown".
                 If strText.Length > 20 Then
-                    btnAll.Text = strText.Substring(0, Math.Min(20, strText.Length)) & "..."
+                    btnAll.Text = strText.Substring(0, System.Math.Min(20, strText.Length)) & "..."
                 End If
 
                 btnMenu.SmallImage = Me.ImageListMenu.Images(45)

@@ -62,7 +62,7 @@ Partial Public Class PowerWindow
         ' Only the button text is shortened. A 25-character caption shows its first 20 characters
         ' plus "...", while the tooltip below still gets the full caption.
         If HierarchyCaption.Length > 20 Then
-            MainSplitButton.Text = HierarchyCaption.Substring(0, Math.Min(20, HierarchyCaption.Length)) & "..."
+            MainSplitButton.Text = HierarchyCaption.Substring(0, System.Math.Min(20, HierarchyCaption.Length)) & "..."
         Else
             MainSplitButton.Text = HierarchyCaption
         End If

@@ -188,7 +188,7 @@ Partial Public Class PowerWindow
                     ' Captions longer than 20 characters are cut to 20 and given an ellipsis. A
                     ' 25-character name becomes its first 20 characters plus "...", 23 in all.
                     If Len(txt) > 20 Then
-                        mnu.Text = txt.Substring(0, Math.Min(20, Len(txt))) & "..."
+                        mnu.Text = txt.Substring(0, System.Math.Min(20, Len(txt))) & "..."
                     Else
                         mnu.Text = txt
                     End If
@@ -207,7 +207,7 @@ Partial Public Class PowerWindow
                     If txt = "" Then txt = CStr(mbr.Name)
                     If txt = "" Then txt = My.Resources.General_NoName_Text
                     If Len(txt) > 20 Then
-                        mnu.Text = txt.Substring(0, Math.Min(20, Len(txt))) & "..."
+                        mnu.Text = txt.Substring(0, System.Math.Min(20, Len(txt))) & "..."
                     Else
                         mnu.Text = txt
                     End If
@@ -224,7 +224,7 @@ Partial Public Class PowerWindow
                     If txt = "" Then txt = CStr(lvl.Name)
                     If txt = "" Then txt = My.Resources.General_NoName_Text
                     If Len(txt) > 20 Then
-                        mnu.Text = txt.Substring(0, Math.Min(20, Len(txt))) & "..."
+                        mnu.Text = txt.Substring(0, System.Math.Min(20, Len(txt))) & "..."
                     Else
                         mnu.Text = txt
                     End If
@@ -241,7 +241,7 @@ Partial Public Class PowerWindow
                     If txt = "" Then txt = CStr(msr.Name)
                     If txt = "" Then txt = My.Resources.General_NoName_Text
                     If Len(txt) > 20 Then
-                        mnuMeasure.Text = txt.Substring(0, Math.Min(20, Len(txt))) & "..."
+                        mnuMeasure.Text = txt.Substring(0, System.Math.Min(20, Len(txt))) & "..."
                     Else
                         mnuMeasure.Text = txt
                     End If
@@ -261,7 +261,7 @@ Partial Public Class PowerWindow
                         mnu.SmallImage = ImageListSmall.Images(82)
                         If attributeText = "" Then attributeText = My.Resources.General_NoName_Text
                         If Len(attributeText) > 20 Then
-                            mnu.Text = attributeText.Substring(0, Math.Min(20, Len(attributeText))) & "..."
+                            mnu.Text = attributeText.Substring(0, System.Math.Min(20, Len(attributeText))) & "..."
                         Else
                             mnu.Text = attributeText
                         End If

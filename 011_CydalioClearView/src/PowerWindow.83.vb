@@ -155,7 +155,7 @@ Partial Public Class PowerWindow
                 ' characters.
                 If RSBSegSelectedMeasure.Tag Is Nothing Then
                     If MyCaption.Length > 20 Then
-                        RSBSegSelectedMeasure.Text = MyCaption.Substring(0, Math.Min(20, MyCaption.Length)) & "..."
+                        RSBSegSelectedMeasure.Text = MyCaption.Substring(0, System.Math.Min(20, MyCaption.Length)) & "..."
                     Else
                         RSBSegSelectedMeasure.Text = MyMeasure.Caption
                     End If

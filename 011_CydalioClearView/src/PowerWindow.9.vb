@@ -73,7 +73,7 @@ Partial Public Class PowerWindow
         ' Only the split button's caption is shortened; a 25-character title shows its first 20
         ' characters plus "...". The menu entry below keeps the full title.
         If MyTitle.Length > 20 Then
-            RSBDistributionSelected.Text = MyTitle.Substring(0, Math.Min(20, MyTitle.Length)) & "..."
+            RSBDistributionSelected.Text = MyTitle.Substring(0, System.Math.Min(20, MyTitle.Length)) & "..."
         Else
             RSBDistributionSelected.Text = MyPivotMeasure.Title
         End If

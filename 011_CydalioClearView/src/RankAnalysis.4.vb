@@ -169,7 +169,7 @@ Partial Public Class RankAnalysis
                     ' Long captions are cut to 20 characters plus "...", e.g. a 25-character label
                     ' shows as 23 characters.
                     If text.Length > 20 Then
-                        column.Text = text.Substring(0, Math.Min(20, text.Length)) & "..."
+                        column.Text = text.Substring(0, System.Math.Min(20, text.Length)) & "..."
                     Else
                         column.Text = text
                     End If
@@ -192,7 +192,7 @@ Partial Public Class RankAnalysis
                         text = "Unknown"
                     End If
                     If text.Length > 20 Then
-                        column.Text = text.Substring(0, Math.Min(20, text.Length)) & "..."
+                        column.Text = text.Substring(0, System.Math.Min(20, text.Length)) & "..."
                     Else
                         column.Text = text
                     End If
@@ -215,7 +215,7 @@ Partial Public Class RankAnalysis
                         text = "Unknown"
                     End If
                     If text.Length > 20 Then
-                        column.Text = text.Substring(0, Math.Min(20, text.Length)) & "..."
+                        column.Text = text.Substring(0, System.Math.Min(20, text.Length)) & "..."
                     Else
                         column.Text = text
                     End If
@@ -238,7 +238,7 @@ Partial Public Class RankAnalysis
                         text = "Unknown"
                     End If
                     If text.Length > 20 Then
-                        column.Text = text.Substring(0, Math.Min(20, text.Length)) & "..."
+                        column.Text = text.Substring(0, System.Math.Min(20, text.Length)) & "..."
                     Else
                         column.Text = text
                     End If
@@ -263,7 +263,7 @@ Partial Public Class RankAnalysis
                             text = "Unknown"
                         End If
                         If text.Length > 20 Then
-                            filter.Text = text.Substring(0, Math.Min(20, text.Length)) & "..."
+                            filter.Text = text.Substring(0, System.Math.Min(20, text.Length)) & "..."
                         Else
                             filter.Text = text
                         End If

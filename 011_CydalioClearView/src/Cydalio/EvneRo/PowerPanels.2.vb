@@ -87,7 +87,7 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.BeginOpen
                     SetPanelProgress(My.Resources.Opening & "...", True)
 
-                Case PivotTableEvents.BeginQuery
+                Case PivotTableEvents.ExecutingQuery
                     SetPanelProgress(My.Resources.Querying & "...", True)
 
                     If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
@@ -106,7 +106,7 @@ Namespace Global.Cydalio.ClearView
                 ' Refresh shares this branch with EndQuery, so the overlay is hidden and the
                 ' status is set to Ready. On an executed sheet the third pass then overwrites that
                 ' status with the Refreshing text.
-                Case PivotTableEvents.EndQuery, PivotTableEvents.QueryError, PivotTableEvents.QueryCancelled, PivotTableEvents.Refresh
+                Case PivotTableEvents.ExecutionCompleted, PivotTableEvents.ExecutionError, PivotTableEvents.ExecutionCancelled, PivotTableEvents.Refresh
                     If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                         MyResultPanel = CType(MySender.Parent, SmartPanel)
 
@@ -117,7 +117,7 @@ Namespace Global.Cydalio.ClearView
 
                     ' Only data of exactly ApplicationError is shown in the panel. Any other error
                     ' data just hides the overlay and resets the status.
-                    If MyProperty = PivotTableEvents.QueryError Then
+                    If MyProperty = PivotTableEvents.ExecutionError Then
                         If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(Common.ErrorInfo.ApplicationError) Then
                             If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                                 MyErrorPanel = CType(MySender.Parent, SmartPanel)
@@ -142,10 +142,10 @@ Namespace Global.Cydalio.ClearView
 
                 ' Nothing in this handler resets the status after these two events, so the
                 ' Retrieving text stays until a later event sets Ready.
-                Case PivotTableEvents.BeginCellsetInfo, PivotTableEvents.CellsetInfo
+                Case PivotTableEvents.ExtractingCellSet, PivotTableEvents.ExtractedCellSet
                     SetPanelProgress(My.Resources.Retrieving & " (Cellset info)...", True)
 
-                Case PivotTableEvents.ShowGraph
+                Case PivotTableEvents.AddGraph
                     If MyData Is Nothing Then
                         Exit Sub
                     End If
@@ -263,7 +263,7 @@ Namespace Global.Cydalio.ClearView
                         MyPivotGraph.Execute()
                     End If
 
-                Case PivotTableEvents.ShowGraph3D
+                Case PivotTableEvents.AddGraph3D
                     If MyData Is Nothing Then
                         Exit Sub
                     End If
@@ -470,7 +470,7 @@ Namespace Global.Cydalio.ClearView
             Select Case MyProperty
                 ' The note is changed only when the dialog is accepted. Cancelling leaves the
                 ' existing comment untouched.
-                Case PivotTableEvents.EditCellNote
+                Case PivotTableEvents.EditComments
                     If MyData Is Nothing Then
                         Exit Sub
                     End If
@@ -491,7 +491,7 @@ Namespace Global.Cydalio.ClearView
 
                 ' Adding a note uses the same dialog flow as editing. The note object arrives
                 ' already created, and only its Comment is set.
-                Case PivotTableEvents.AddCellNote
+                Case PivotTableEvents.AddComments
                     If MyData Is Nothing Then
                         Exit Sub
                     End If
@@ -516,7 +516,7 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.BeginOpen
                     SetPanelProgress(My.Resources.Opening & "...", True)
 
-                Case PivotTableEvents.BeginQuery
+                Case PivotTableEvents.ExecutingQuery
                     SetPanelProgress(My.Resources.Querying & "...", True)
 
                 Case PivotTableEvents.BeginExecute
@@ -535,21 +535,21 @@ Namespace Global.Cydalio.ClearView
                         SetCellActionsEnabled(True)
                     End If
 
-                Case PivotTableEvents.EndQuery
+                Case PivotTableEvents.ExecutionCompleted
                     SetPanelProgress(My.Resources.Ready, False)
 
-                Case PivotTableEvents.QueryError
+                Case PivotTableEvents.ExecutionError
                     If Not IsDocumentChanged Then
                         UpdateRibbon()
                     End If
 
-                Case PivotTableEvents.QueryCancelled
+                Case PivotTableEvents.ExecutionCancelled
                     SetPanelProgress(My.Resources.Ready, False)
 
                 Case PivotTableEvents.Refresh
                     SetPanelProgress(My.Resources.Refreshing & "...", True)
 
-                Case PivotTableEvents.CellSelected, PivotTableEvents.CellDoubleClicked
+                Case PivotTableEvents.SingleCellSelected, PivotTableEvents.CellDoubleClicked
                     OnTableCellSelected(MyData)
 
                 ' All three events open the measure for exploration. The check needs the sender's
