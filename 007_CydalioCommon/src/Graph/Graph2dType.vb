@@ -126,5 +126,64 @@ Namespace Graph
         ' Stacked Doughnut types
         Doughnut2DStacked
         Doughnut3DStacked
+        Area = AreaClustered
+        Area2d = AreaClustered
+        Area3D = Area3DClustered
+        AreaStacked100 = Area100Percent
+        Area3DStacked100 = Area3D100Percent
+        ColumnStacked100 = Column100Percent
+        Column3D = Column3DMultiRow
+        Column3DStacked100 = Column3D100Percent
+        BarStacked100 = Bar100Percent
+        Bar3D = Bar3DMultiRow
+        Bar3DStacked100 = Bar3D100Percent
+        ConeColumnClustered = ColumnCone3DClustered
+        ConeColumnStacked = ColumnCone3DStacked
+        ConeColumnStacked100 = ColumnCone3D100Percent
+        ConeColumn3D = ColumnCone3DMultiRow
+        ConeBarClustered = BarCone3DClustered
+        ConeBarStacked = BarCone3DStacked
+        ConeBarStacked100 = BarCone3D100Percent
+        ConeBar3D = BarCone3DMultiRow
+        CylinderColumnClustered = ColumnCylinder3DClustered
+        CylinderColumnStacked = ColumnCylinder3DStacked
+        CylinderColumnStacked100 = ColumnCylinder3D100Percent
+        CylinderColumn3D = ColumnCylinder3DMultiRow
+        CylinderBarClustered = BarCylinder3DClustered
+        CylinderBarStacked = BarCylinder3DStacked
+        CylinderBarStacked100 = BarCylinder3D100Percent
+        CylinderBar3D = BarCylinder3DMultiRow
+        PyramidColumnClustered = ColumnPyramid3DClustered
+        PyramidColumnStacked = ColumnPyramid3DStacked
+        PyramidColumnStacked100 = ColumnPyramid3D100Percent
+        PyramidColumn3D = ColumnPyramid3DMultiRow
+        PyramidBarClustered = BarPyramid3DClustered
+        PyramidBarStacked = BarPyramid3DStacked
+        PyramidBarStacked100 = BarPyramid3D100Percent
+        PyramidBar3D = BarPyramid3DMultiRow
+        Line = LineClustered
+        Line2d = LineClustered
+        Line3D = Line3DClustered
+        LineWithMarkers = LineClusteredMarker
+        LineMarkers = LineClusteredMarker
+        StackedLine = LineStacked
+        StackedLineWithMarkers = LineStackedMarker
+        LineMarkersStacked = LineStackedMarker
+        StepLine = StepClustered
+        StepLineStacked = StepStacked
+        StepLineMarkers = StepClusteredMarker
+        StepLineMarkersStacked = StepStackedMarker
+        StepLine3D = Step3DClustered
+        StepLine3DStacked = Step3DStacked
+        Pie = Pie2D
+        PieExploded = Pie2DExploded
+        PieStacked = Pie2DStacked
+        Doughnut = Doughnut2D
+        DoughnutExploded = Doughnut2DExploded
+        DoughnutStacked = Doughnut2DStacked
+        RadarMarkers = RadarWithMarkers
+        Scatter = ScatteredWithMarkers
+        XYScatter = ScatteredWithMarkers
+        Line100Percent = Doughnut3DStacked + 1
     End Enum
 End Namespace
