@@ -24,7 +24,7 @@ Partial Public Class PowerPanels
         ' place, and the general paste button stays enabled while either copy can be pasted.
         RBPastePanel.Enabled = (Not RBCopyPanel.Tag Is Nothing AndAlso IsCopyPanelPresent())
         RBPastePanelMembers.Enabled = (Not RBCopyPanelMembers.Tag Is Nothing AndAlso IsCopyPanelMembersPresent())
-        RBPaste.Enabled = (RBPastePanel.Enabled OrElse RBPastePanelMembers.Enabled)
+        RSBPaste.Enabled = (RBPastePanel.Enabled OrElse RBPastePanelMembers.Enabled)
     End Sub
 
     ''' <summary>
@@ -55,18 +55,18 @@ Partial Public Class PowerPanels
         RBCopyPanelMembers.Tag = New PPCopyPanel(myPanel.ID, p)
         RBPastePanel.Enabled = (Not RBCopyPanel.Tag Is Nothing AndAlso IsCopyPanelPresent())
         RBPastePanelMembers.Enabled = (Not RBCopyPanelMembers.Tag Is Nothing AndAlso IsCopyPanelMembersPresent())
-        RBPaste.Enabled = (RBPastePanel.Enabled OrElse RBPastePanelMembers.Enabled)
+        RSBPaste.Enabled = (RBPastePanel.Enabled OrElse RBPastePanelMembers.Enabled)
     End Sub
     ''' <summary>
     ''' Returns the first open page that is an IBaseDocument and contains the panel. It returns
     ''' Nothing when no tabs are open or no document matches.
     ''' </summary>
     Friend Function GetDocumentByPanelID(ByVal MyId As String) As Cydalio.Win.OLAP.Source.IBaseDocument
-        Dim b As Boolean = (Me.TabbedMdiManager1.Pages.Count > 0)
+        Dim b As Boolean = (Me.DockingTabFill.TabPages.Count > 0)
         If b Then
             Dim p As C1.Win.C1Command.C1DockingTabPage
             Dim myInterface As Type
-            For Each p In Me.TabbedMdiManager1.Pages
+            For Each p In Me.DockingTabFill.TabPages
                 myInterface = p.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
@@ -81,11 +81,11 @@ Partial Public Class PowerPanels
         Return Nothing
     End Function
     Friend Function GetSheetByPanelID(ByVal MyId As String) As Cydalio.Win.OLAP.Source.CVReportSheet
-        Dim b As Boolean = (Me.TabbedMdiManager1.Pages.Count > 0)
+        Dim b As Boolean = (Me.DockingTabFill.TabPages.Count > 0)
         If b Then
             Dim p As C1.Win.C1Command.C1DockingTabPage
             Dim myInterface As Type
-            For Each p In Me.TabbedMdiManager1.Pages
+            For Each p In Me.DockingTabFill.TabPages
                 myInterface = p.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
@@ -107,11 +107,11 @@ Partial Public Class PowerPanels
     End Function
     Friend Function GetPanelByID(ByVal MyId As String) As Cydalio.Win.Controls.SmartPanel
         Dim myControl As Cydalio.Win.Controls.SmartPanel = Nothing
-        Dim b As Boolean = (Me.TabbedMdiManager1.Pages.Count > 0)
+        Dim b As Boolean = (Me.DockingTabFill.TabPages.Count > 0)
         If b Then
             Dim p As C1.Win.C1Command.C1DockingTabPage
             Dim myInterface As Type
-            For Each p In Me.TabbedMdiManager1.Pages
+            For Each p In Me.DockingTabFill.TabPages
                 myInterface = p.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
                 b = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If b Then
@@ -168,11 +168,11 @@ Partial Public Class PowerPanels
         ' This finds the panel the members were copied from, not the current one. The first page
         ' holding that identifier wins.
         Dim myPanel As Cydalio.Win.Controls.SmartPanel = Nothing
-        bCheck = (Me.TabbedMdiManager1.Pages.Count > 0)
+        bCheck = (Me.DockingTabFill.TabPages.Count > 0)
         If bCheck Then
             Dim p As C1.Win.C1Command.C1DockingTabPage
             Dim myInterface As Type
-            For Each p In Me.TabbedMdiManager1.Pages
+            For Each p In Me.DockingTabFill.TabPages
                 myInterface = p.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
                 bCheck = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
                 If bCheck Then

@@ -18,13 +18,13 @@ Partial Public Class PowerPanels
         Dim objType As Type
         Dim Oldpage As IBaseDocument
 
-        If Me.CopyPanelClipboard.Data Is Nothing Then Return
+        If Me.RBCopyPanel.Tag Is Nothing Then Return
         ' The check is on the exact runtime type, so an object of a class derived from PPCopyPanel
         ' is treated as nothing to paste.
-        If Me.CopyPanelClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then Return
+        If Me.RBCopyPanel.Tag.GetType() IsNot GetType(PPCopyPanel) Then Return
 
         objCopyPanelData = Nothing
-        objCopyPanelData = CType(Me.CopyPanelClipboard.Data, PPCopyPanel)
+        objCopyPanelData = CType(Me.RBCopyPanel.Tag, PPCopyPanel)
         If objCopyPanelData Is Nothing Then Return
         If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
 
@@ -48,7 +48,7 @@ Partial Public Class PowerPanels
         ' A found panel with no child controls is not pasted.
         If p.Controls.Count <= 0 Then Return
 
-        objReportSheet = Me.ActiveReportSheet
+        objReportSheet = Me.CurrentSheet
         If objReportSheet Is Nothing Then Return
 
         objReportSheet.PastePanel(p)
@@ -64,15 +64,15 @@ Partial Public Class PowerPanels
         Dim objType As Type
         Dim Oldpage As IBaseDocument
 
-        If Me.CopyPanelMembersClipboard.Data Is Nothing Then
+        If Me.RBCopyPanelMembers.Tag Is Nothing Then
             Return False
         End If
-        If Me.CopyPanelMembersClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then
+        If Me.RBCopyPanelMembers.Tag.GetType() IsNot GetType(PPCopyPanel) Then
             Return False
         End If
 
         objCopyPanelData = Nothing
-        objCopyPanelData = CType(Me.CopyPanelMembersClipboard.Data, PPCopyPanel)
+        objCopyPanelData = CType(Me.RBCopyPanelMembers.Tag, PPCopyPanel)
         If objCopyPanelData Is Nothing Then
             Return False
         End If
@@ -85,7 +85,7 @@ Partial Public Class PowerPanels
         ' no such requirement.
         If objCopyPanelData.Tag.GetType() IsNot GetType(ParserBuilder) Then Return False
 
-        p = Me.SelectedPanel
+        p = Me.CurrentPanel
         If p Is Nothing Then
             Return False
         End If
@@ -124,15 +124,15 @@ Partial Public Class PowerPanels
         Dim objType As Type
         Dim Oldpage As IBaseDocument
 
-        If Me.CopyPanelClipboard.Data Is Nothing Then
+        If Me.RBCopyPanel.Tag Is Nothing Then
             Return False
         End If
-        If Me.CopyPanelClipboard.Data.GetType() IsNot GetType(PPCopyPanel) Then
+        If Me.RBCopyPanel.Tag.GetType() IsNot GetType(PPCopyPanel) Then
             Return False
         End If
 
         objCopyPanelData = Nothing
-        objCopyPanelData = CType(Me.CopyPanelClipboard.Data, PPCopyPanel)
+        objCopyPanelData = CType(Me.RBCopyPanel.Tag, PPCopyPanel)
         If objCopyPanelData Is Nothing Then
             Return False
         End If
@@ -140,7 +140,7 @@ Partial Public Class PowerPanels
             Return False
         End If
 
-        p = Me.SelectedPanel
+        p = Me.CurrentPanel
         If p Is Nothing Then
             Return False
         End If
@@ -170,7 +170,7 @@ Partial Public Class PowerPanels
 
     Private Sub OnRBSnapShotNewWindow(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim objPage As IBaseDocument
-        objPage = Me.SelectedItem
+        objPage = Me.CurrentDocument
         If objPage Is Nothing Then Return
 
         ' The page is marked saved before the close below, so the close sees it as not dirty.
@@ -184,7 +184,7 @@ Partial Public Class PowerPanels
 #Region "Edit Ribbon"
     Private Sub OnRSBConnectToCube(ByVal MySender As Object, ByVal e As System.EventArgs)
 
-        Dim objPivot As PivotTable = Me.SelectedPivotTable
+        Dim objPivot As PivotTable = Me.PivotTable
         If objPivot Is Nothing Then Return
 
         ' Reconnect is called on the pivot only when drill is enabled. The Reconnect event is

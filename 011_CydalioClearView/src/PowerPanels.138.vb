@@ -144,26 +144,26 @@ Partial Public Class PowerPanels
     Friend Sub UpdateRecentDocumentList(ByVal MyFilename As String)
         ' Before InitializeRecentDocumentList runs, added files are silently ignored.
         If Me.mvarRecentDocumentList IsNot Nothing Then
-            Me.mvarRecentDocumentList.AddDocument(MyFilename)
+            Me.mvarRecentDocumentList.Update(MyFilename)
         End If
     End Sub
 
     Private Sub SaveRecentDocumentList()
         If Me.mvarRecentDocumentList IsNot Nothing Then
-            Me.mvarRecentDocumentList.Save()
+            Me.mvarRecentDocumentList.SaveRecentDocumentList()
         End If
     End Sub
 
     Private Sub InitializeRecentDocumentList()
         ' The setting can be Nothing when no list was ever saved; an empty collection is
         ' created so the list always gets a non-null store.
-        If My.Settings.CurrentRecentDocumentList Is Nothing Then
-            My.Settings.CurrentRecentDocumentList = New Collections.Specialized.StringCollection
+        If My.Settings.RecentDocuments Is Nothing Then
+            My.Settings.RecentDocuments = New Collections.Specialized.StringCollection
         End If
         ' Clearing first keeps repeated initialisation from duplicating the recent items in
         ' the menu.
-        Me.RibbonMain.ApplicationMenu.RightPaneItems.Clear()
-        mvarRecentDocumentList = New RecentDocumentList(Me.RibbonMain.ApplicationMenu.RightPaneItems, My.Settings.CurrentRecentDocumentList, AddressOf LoadRecentDocument)
+        Me.CPRibbon.ApplicationMenu.RightPaneItems.Clear()
+        mvarRecentDocumentList = New RecentDocumentList(Me.CPRibbon.ApplicationMenu.RightPaneItems, My.Settings.RecentDocuments, AddressOf LoadRecentDocument)
     End Sub
 
     Private Sub LoadRecentDocument(ByVal MyFilename As String)
@@ -195,4 +195,25 @@ Partial Public Class PowerPanels
 
 #End Region
 
+    ''' <summary>
+    ''' The ribbon's tabs and groups follow the active document (InitialiseRibbon).
+    ''' </summary>
+    Private Sub ShowToolbars()
+        Me.InitialiseRibbon()
+    End Sub
+
+    ''' <summary>
+    ''' With no active document the status bar shows its placeholders, which SetStatusBarMenus
+    ''' puts back before it looks for a document.
+    ''' </summary>
+    Private Sub ClearDocumentStatus()
+        Me.SetStatusBarMenus()
+    End Sub
+
+    ''' <summary>
+    ''' The status bar shows the active document's server, database, cube and cell counts.
+    ''' </summary>
+    Private Sub UpdateProgressStatus()
+        Me.SetStatusBarMenus()
+    End Sub
 End Class

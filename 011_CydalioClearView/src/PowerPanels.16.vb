@@ -147,4 +147,31 @@ Partial Public Class PowerPanels
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' The distribution buttons follow the selected distribution measure: enabled while one is
+    ''' selected, disabled after the reset.
+    ''' </summary>
+    Private Sub SetDistributionButtons()
+        Dim MyEnabled As Boolean = RSBDistributionSelected.Tag IsNot Nothing
+        DistributionExplorer.Enabled = MyEnabled
+        RBDistributionCheckAll.Enabled = MyEnabled
+        RBDistributionUnCheckAll.Enabled = MyEnabled
+        RBDistributionRun.Enabled = MyEnabled
+        RBDistributionExplorer.Enabled = MyEnabled
+        RTLowAreaSegments.Enabled = MyEnabled
+        RTLowAreaColor.Enabled = MyEnabled
+        RTHighAreaSegments.Enabled = MyEnabled
+        RTHighAreaColor.Enabled = MyEnabled
+        RTBParameter.Enabled = MyEnabled
+        RTBReferenceColor.Enabled = MyEnabled
+    End Sub
+
+    ''' <summary>
+    ''' Runs a measure's distribution analysis on the current pivot table when MyRun is set, as
+    ''' OnDistributionRun does.
+    ''' </summary>
+    Private Sub RunDistribution(ByVal MyDistributionAnalysis As Object, ByVal MyRun As Boolean)
+        If Not MyRun OrElse MyDistributionAnalysis Is Nothing OrElse Me.PivotTable Is Nothing Then Exit Sub
+        Me.PivotTable.ExecuteCommand(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
+    End Sub
 End Class

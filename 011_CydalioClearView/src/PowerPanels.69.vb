@@ -91,7 +91,7 @@ Partial Public Class PowerPanels
         Me.RSBPivotGraph2D.Items.Clear()
         Me.RSBPivotGraph2D.Tag = Nothing
 
-        PivotGraphPanel = CType(GetPivotPanel(), SmartPanel)
+        PivotGraphPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraphPanel Is Nothing Then Exit Sub
 
         PivotGraphMeasures = CType(MyPivotTable.Query.Measures, PivotMeasures)
@@ -194,7 +194,7 @@ Partial Public Class PowerPanels
         Me.RSBPivotGraph3D.Items.Clear()
         Me.RSBPivotGraph3D.Tag = Nothing
 
-        PivotGraph3DPanel = CType(GetPivotPanel(), SmartPanel)
+        PivotGraph3DPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraph3DPanel Is Nothing Then Exit Sub
 
         PivotGraphMeasures = CType(MyPivotTable.Query.Measures, PivotMeasures)
@@ -242,26 +242,26 @@ Partial Public Class PowerPanels
         If MyPivotTable Is Nothing Then Exit Sub
 
         ' The option items are created only while the ribbon menu is empty, and later calls
-        ' only refresh their state. CreatePivotOptionsMenus must assign the fields used below,
+        ' only refresh their state. PreparePivotOptionsMenus must assign the fields used below,
         ' or they stay Nothing.
-        If Me.RibbonMenuPivotOptions.Items.Count = 0 Then
+        If Me.RGPivotOptionsShowHide.Items.Count = 0 Then
 
-            Me.CreatePivotOptionsMenus()
+            Me.PreparePivotOptionsMenus()
 
         End If
 
         ' At most one display toggle ends up pressed, and none is pressed if the mode is not
         ' one of these three.
-        Me.MenuPivotDisplaySimple.Pressed = PivotTableGetDisplayMode(MyPivotTable) = PivotDisplayMode.Simple
-        Me.MenuPivotDisplayPivot.Pressed = PivotTableGetDisplayMode(MyPivotTable) = PivotDisplayMode.Pivot
-        Me.MenuPivotDisplayTable.Pressed = PivotTableGetDisplayMode(MyPivotTable) = PivotDisplayMode.Table
+        Me.MenuPivotDisplaySimple.Pressed = MyPivotTable.DisplayMode = PivotDisplayMode.Simple
+        Me.MenuPivotDisplayPivot.Pressed = MyPivotTable.DisplayMode = PivotDisplayMode.Pivot
+        Me.MenuPivotDisplayTable.Pressed = MyPivotTable.DisplayMode = PivotDisplayMode.Table
 
-        Me.MenuPivotShowHideHeaders.Checked = PivotTableGetShowHideHeaders(MyPivotTable)
-        Me.MenuPivotShowHideRows.Checked = PivotTableGetShowHideRows(MyPivotTable)
-        Me.MenuPivotShowHideColumns.Checked = PivotTableGetShowHideColumns(MyPivotTable)
+        Me.MenuPivotShowHideHeaders.Checked = MyPivotTable.ShowHeaders
+        Me.MenuPivotShowHideRows.Checked = MyPivotTable.ShowFixedRows
+        Me.MenuPivotShowHideColumns.Checked = MyPivotTable.ShowFixedColumns
 
-        Me.MenuAutoResizeRows.Checked = PivotTableGetAutoResizeRows(MyPivotTable)
-        Me.MenuAutoResizeColumns.Checked = PivotTableGetAutoResizeColumns(MyPivotTable)
+        Me.MenuAutoResizeRows.Checked = MyPivotTable.AutoResizeRows
+        Me.MenuAutoResizeColumns.Checked = MyPivotTable.AutoResizeColumns
 
     End Sub
 

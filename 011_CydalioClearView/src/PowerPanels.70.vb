@@ -22,7 +22,7 @@ Partial Public Class PowerPanels
         ' Both groups are filled together below, so a non-empty report-type group means this
         ' already ran. Without this return, repeated calls would add duplicate buttons and attach
         ' each Click handler again.
-        If Me.RibbonGroupReportType.Items.Count > 0 Then Return
+        If Me.RGPivotOptionsDisplay.Items.Count > 0 Then Return
 
         ' Button Toggle Group 
         RTGReportType = New RibbonToggleGroup
@@ -41,16 +41,16 @@ Partial Public Class PowerPanels
 
         ' Items appear in the order they are added. The separator splits the show/hide boxes from
         ' the auto-resize boxes.
-        Me.RibbonGroupPivotOptions.Items.Add(MenuPivotShowHideHeaders)
-        Me.RibbonGroupPivotOptions.Items.Add(MenuPivotShowHideRows)
-        Me.RibbonGroupPivotOptions.Items.Add(MenuPivotShowHideColumns)
-        Me.RibbonGroupPivotOptions.Items.Add(New RibbonSeparator)
-        Me.RibbonGroupPivotOptions.Items.Add(MenuAutoResizeRows)
-        Me.RibbonGroupPivotOptions.Items.Add(MenuAutoResizeColumns)
+        Me.RGPivotOptionsShowHide.Items.Add(MenuPivotShowHideHeaders)
+        Me.RGPivotOptionsShowHide.Items.Add(MenuPivotShowHideRows)
+        Me.RGPivotOptionsShowHide.Items.Add(MenuPivotShowHideColumns)
+        Me.RGPivotOptionsShowHide.Items.Add(New RibbonSeparator)
+        Me.RGPivotOptionsShowHide.Items.Add(MenuAutoResizeRows)
+        Me.RGPivotOptionsShowHide.Items.Add(MenuAutoResizeColumns)
 
-        Me.RibbonGroupReportType.Items.Add(MenuPivotDisplaySimple)
-        Me.RibbonGroupReportType.Items.Add(MenuPivotDisplayPivot)
-        Me.RibbonGroupReportType.Items.Add(MenuPivotDisplayTable)
+        Me.RGPivotOptionsDisplay.Items.Add(MenuPivotDisplaySimple)
+        Me.RGPivotOptionsDisplay.Items.Add(MenuPivotDisplayPivot)
+        Me.RGPivotOptionsDisplay.Items.Add(MenuPivotDisplayTable)
 
         RTGReportType.Name = "RTGReportType"
 
@@ -96,7 +96,7 @@ Partial Public Class PowerPanels
         MenuAutoResizeColumns.Name = "MenuAutoResizeColumns"
         MenuAutoResizeColumns.SmallImage = My.Resources.AutoResizeColumns
 
-        Me.RibbonGroupReportType.Image = My.Resources.ReportType
+        Me.RGPivotOptionsDisplay.Image = My.Resources.ReportType
 
         MenuPivotDisplaySimple.SmallImage = My.Resources.Simple
         MenuPivotDisplayPivot.SmallImage = My.Resources.Pivot
@@ -127,7 +127,7 @@ Partial Public Class PowerPanels
 
         ' CType throws if the active child is another form type. Only the case with no active
         ' child reaches the Nothing check.
-        ThisPivotTable = CType(Me.ActiveMdiChild, PivotTable)
+        ThisPivotTable = Me.PivotTable
         If ThisPivotTable Is Nothing Then Return
 
         ' This is created before Try, so if the constructor throws there is nothing to dispose.
@@ -156,7 +156,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Return
 
-        ThisPivotTable = CType(Me.ActiveMdiChild, PivotTable)
+        ThisPivotTable = Me.PivotTable
         If ThisPivotTable Is Nothing Then Return
 
         ' Select Case True runs the first Case whose reference comparison holds.
@@ -164,36 +164,36 @@ Partial Public Class PowerPanels
 
             ' PivotTable Display Options
             Case MySender Is Me.MenuPivotDisplaySimple
-                ThisPivotTable.Layout = PivotDisplayMode.Normal
+                ThisPivotTable.DisplayMode = PivotDisplayMode.Simple
 
             Case MySender Is Me.MenuPivotDisplayPivot
-                ThisPivotTable.Layout = PivotDisplayMode.Pivot
+                ThisPivotTable.DisplayMode = PivotDisplayMode.Pivot
 
             Case MySender Is Me.MenuPivotDisplayTable
-                ThisPivotTable.Layout = PivotDisplayMode.Tabular
+                ThisPivotTable.DisplayMode = PivotDisplayMode.Table
 
             ' PivotTable Toggle Options
             Case MySender Is Me.MenuPivotShowHideHeaders
                 ' Each toggle flips the table's own state rather than reading the check box.
                 ' RefreshPivotOptions then brings the ribbon back in line with the table.
                 ThisPivotTable.ShowHeaders = Not ThisPivotTable.ShowHeaders
-                Me.RefreshPivotOptions(ThisPivotTable)
+                Me.InitialisePivotOptionsMenus(ThisPivotTable)
 
             Case MySender Is Me.MenuPivotShowHideRows
-                ThisPivotTable.ShowRows = Not ThisPivotTable.ShowRows
-                Me.RefreshPivotOptions(ThisPivotTable)
+                ThisPivotTable.ShowFixedRows = Not ThisPivotTable.ShowFixedRows
+                Me.InitialisePivotOptionsMenus(ThisPivotTable)
 
             Case MySender Is Me.MenuPivotShowHideColumns
-                ThisPivotTable.ShowColumns = Not ThisPivotTable.ShowColumns
-                Me.RefreshPivotOptions(ThisPivotTable)
+                ThisPivotTable.ShowFixedColumns = Not ThisPivotTable.ShowFixedColumns
+                Me.InitialisePivotOptionsMenus(ThisPivotTable)
 
             Case MySender Is Me.MenuAutoResizeRows
                 ThisPivotTable.AutoResizeRows = Not ThisPivotTable.AutoResizeRows
-                Me.RefreshPivotOptions(ThisPivotTable)
+                Me.InitialisePivotOptionsMenus(ThisPivotTable)
 
             Case MySender Is Me.MenuAutoResizeColumns
                 ThisPivotTable.AutoResizeColumns = Not ThisPivotTable.AutoResizeColumns
-                Me.RefreshPivotOptions(ThisPivotTable)
+                Me.InitialisePivotOptionsMenus(ThisPivotTable)
 
         End Select
 

@@ -37,20 +37,20 @@ Partial Public Class PowerPanels
                 ' The Tag must be exactly Hierarchy; a Tag of a derived type is ignored rather
                 ' than searched for.
                 If Not lCommandbutton.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then Exit Sub
-                If PowerPanel Is Nothing Then Exit Sub
-                PowerPanel.Find(CType(lCommandbutton.Tag, Cydalio.Connectors.Olap.Hierarchy))
+                If Me.PivotTable Is Nothing Then Exit Sub
+                Me.PivotTable.Find(CType(lCommandbutton.Tag, Cydalio.Connectors.Olap.Hierarchy))
             Case MySender.GetType Is GetType(C1.Win.C1Ribbon.RibbonSplitButton)
                 Dim lSplitButton As C1.Win.C1Ribbon.RibbonSplitButton = CType(MySender, C1.Win.C1Ribbon.RibbonSplitButton)
                 If lSplitButton.Tag Is Nothing Then Exit Sub
                 If Not lSplitButton.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then Exit Sub
-                If PowerPanel Is Nothing Then Exit Sub
-                PowerPanel.Find(CType(lSplitButton.Tag, Cydalio.Connectors.Olap.Hierarchy))
+                If Me.PivotTable Is Nothing Then Exit Sub
+                Me.PivotTable.Find(CType(lSplitButton.Tag, Cydalio.Connectors.Olap.Hierarchy))
         End Select
 
     End Sub
 
     Private Sub OnRBSwapAxis(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim pivTable As PivotTable = PowerPanel
+        Dim pivTable As PivotTable = Me.PivotTable
 
         ' Nothing when there is no current panel; the swap is then skipped.
         If pivTable Is Nothing Then Exit Sub

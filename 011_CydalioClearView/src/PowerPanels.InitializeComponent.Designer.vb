@@ -3000,8 +3000,48 @@ Partial Class PowerPanels
         AddHandler Me.RBGraph3DTypeBar.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeScatter.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeSurface.Click, AddressOf Me.OnGraph3dType
+        ' Controls the pieces use beyond the designer file's list
+        '
+        'DocumentLabel
+        '
+        Me.DocumentLabel = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.DocumentLabel.Name = "DocumentLabel"
+        Me.CVSTatusBar.LeftPaneItems.Insert(Me.CVSTatusBar.LeftPaneItems.IndexOf(Me.SBPanelServer), Me.DocumentLabel)
+        '
+        'ServerCaptionLabel
+        '
+        Me.ServerCaptionLabel = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.ServerCaptionLabel.Name = "ServerCaptionLabel"
+        Me.ServerCaptionLabel.Text = "Server:"
+        Me.CVSTatusBar.LeftPaneItems.Insert(Me.CVSTatusBar.LeftPaneItems.IndexOf(Me.SBPanelServer), Me.ServerCaptionLabel)
+        '
+        'DatabaseCaptionLabel
+        '
+        Me.DatabaseCaptionLabel = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.DatabaseCaptionLabel.Name = "DatabaseCaptionLabel"
+        Me.DatabaseCaptionLabel.Text = "Database:"
+        Me.CVSTatusBar.LeftPaneItems.Insert(Me.CVSTatusBar.LeftPaneItems.IndexOf(Me.SBPanelDatabase), Me.DatabaseCaptionLabel)
+        '
+        'CubeCaptionLabel
+        '
+        Me.CubeCaptionLabel = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.CubeCaptionLabel.Name = "CubeCaptionLabel"
+        Me.CubeCaptionLabel.Text = "Cube:"
+        Me.CVSTatusBar.LeftPaneItems.Insert(Me.CVSTatusBar.LeftPaneItems.IndexOf(Me.SBPanelCube), Me.CubeCaptionLabel)
+        '
+        'mnuSaveAsExcel
+        '
+        Me.mnuSaveAsExcel = New C1.Win.C1Ribbon.RibbonCheckBox()
+        Me.mnuSaveAsExcel.Name = "mnuSaveAsExcel"
+        Me.mnuSaveAsExcel.Text = "Save as Excel without asking"
+        Me.RBSaveAs.Items.Add(Me.mnuSaveAsExcel)
     End Sub
 
 #End Region
+    Friend WithEvents DocumentLabel As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents ServerCaptionLabel As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents DatabaseCaptionLabel As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents CubeCaptionLabel As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents mnuSaveAsExcel As C1.Win.C1Ribbon.RibbonCheckBox
 
 End Class

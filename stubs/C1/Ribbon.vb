@@ -1242,6 +1242,12 @@ Namespace C1.Win.C1Ribbon
 
         Private mAppMenu As RibbonApplicationMenu
         Private mQat As RibbonQat
+        ''' <summary>The application menu that ApplicationMenuHolder holds.</summary>
+        Public ReadOnly Property ApplicationMenu As RibbonApplicationMenu
+            Get
+                Return ApplicationMenuHolder
+            End Get
+        End Property
         Public Property ApplicationMenuHolder As RibbonApplicationMenu
             Get
                 Return mAppMenu
