@@ -83,5 +83,25 @@ Public Class Graph3DStylesExplorer
 
     End Sub
 
+    ''' <summary>
+    ''' Whether the explorer lies inside the working area of a screen.
+    ''' </summary>
+    Friend Function IsOnScreen() As Boolean
+        Dim MyBounds As Rectangle = Me.RectangleToScreen(Me.ClientRectangle)
+        Return Screen.AllScreens.Any(Function(s) s.WorkingArea.IntersectsWith(MyBounds))
+    End Function
 
+    ''' <summary>
+    ''' Brings the window that holds the explorer back inside the nearest screen's working area;
+    ''' MyShow also makes the explorer visible.
+    ''' </summary>
+    Friend Sub MoveOnScreen(ByVal MyShow As Boolean)
+        Dim MyForm As Form = Me.FindForm()
+        If MyForm IsNot Nothing AndAlso MyForm.WindowState = FormWindowState.Normal Then
+            Dim MyArea As Rectangle = Screen.FromControl(MyForm).WorkingArea
+            MyForm.Left = System.Math.Max(MyArea.Left, System.Math.Min(MyForm.Left, MyArea.Right - MyForm.Width))
+            MyForm.Top = System.Math.Max(MyArea.Top, System.Math.Min(MyForm.Top, MyArea.Bottom - MyForm.Height))
+        End If
+        If MyShow Then Me.Visible = True
+    End Sub
 End Class

@@ -16,13 +16,13 @@ Partial Public Class PowerPanels
         Dim MyString2 As String
 
         LoadPivotTableStyles()
-        ItmPivotTableStyle = CType(IPivotTable, IPivotTableStyle)
+        ItmPivotTableStyle = Me.IPivotTableStyle
         ' The groups are disabled before the early return so the ribbon cannot edit a style
         ' when there is no table style to apply it to.
         RCBPivotTableStyles.Enabled = Not ItmPivotTableStyle Is Nothing
-        RibbonGroupFont.Enabled = Not ItmPivotTableStyle Is Nothing
-        RibbonGroupAlignment.Enabled = Not ItmPivotTableStyle Is Nothing
-        RibbonGroupBorders.Enabled = Not ItmPivotTableStyle Is Nothing
+        RGFont.Enabled = Not ItmPivotTableStyle Is Nothing
+        RGAlignment.Enabled = Not ItmPivotTableStyle Is Nothing
+        RGBorder.Enabled = Not ItmPivotTableStyle Is Nothing
         If ItmPivotTableStyle Is Nothing Then Return
 
         MyStyle = Nothing
@@ -75,26 +75,26 @@ Partial Public Class PowerPanels
             ' The size is shown as a whole number, and CInt rounds half to even, so 10.5 shows
             ' as 10 and 11.5 as 12.
             RCBFontSize.Text = CStr(CInt(MyStyle.Font.Size))
-            ToolBarButtonBoldText.Checked = MyStyle.Font.Bold
-            ToolBarButtonItalicText.Checked = MyStyle.Font.Italic
-            ToolBarButtonUnderlineText.Checked = MyStyle.Font.Underline
-            RCBTextColor.Color = MyStyle.ForeColor
-            RCBBackColor.Color = MyStyle.BackColor
+            RBBold.Checked = MyStyle.Font.Bold
+            RBItalic.Checked = MyStyle.Font.Italic
+            RBUnderline.Checked = MyStyle.Font.Underline
+            RBForeColor.Color = MyStyle.ForeColor
+            RBBackColor.Color = MyStyle.BackColor
             ' Setting DefaultColor too makes the picker's default choice the style's current
             ' colour.
-            RCBTextColor.DefaultColor = MyStyle.ForeColor
-            RCBBackColor.DefaultColor = MyStyle.BackColor
-            ToggleButtonEffectsPlain.Checked = MyStyle.TextEffect = TextEffectEnum.Flat
-            ToggleButtonEffectsInset.Checked = MyStyle.TextEffect = TextEffectEnum.Inset
-            ToggleButtonEffectsRaised.Checked = MyStyle.TextEffect = TextEffectEnum.Raised
+            RBForeColor.DefaultColor = MyStyle.ForeColor
+            RBBackColor.DefaultColor = MyStyle.BackColor
+            RTBTextEffectFlat.Checked = MyStyle.TextEffect = TextEffectEnum.Flat
+            RTBTextEffectInset.Checked = MyStyle.TextEffect = TextEffectEnum.Inset
+            RTBTextEffectRaised.Checked = MyStyle.TextEffect = TextEffectEnum.Raised
             RCBBorderColor.Color = MyStyle.Border.Color
             RCBBorderColor.DefaultColor = MyStyle.Border.Color
-            RbtnTextLeft.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Near
-            RbtnTextCenter.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Center
-            RbtnTextRight.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Far
-            RbtnTextTop.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Near
-            RbtnTextMiddle.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Center
-            RbtnTextBottom.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Far
+            RTBNear.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Near
+            RTBCenter.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Center
+            RTBFar.Checked = MyStyle.StringFormat.Alignment = System.Drawing.StringAlignment.Far
+            RTBTop.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Near
+            RTBMiddle.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Center
+            RTBBottom.Checked = MyStyle.StringFormat.LineAlignment = System.Drawing.StringAlignment.Far
             RBBorderNone.Checked = MyStyle.Border.Style = BorderStyleEnum.None
             RBBorderDotted.Checked = MyStyle.Border.Style = BorderStyleEnum.Dotted
             RBBorderDouble.Checked = MyStyle.Border.Style = BorderStyleEnum.Double
@@ -118,10 +118,10 @@ Partial Public Class PowerPanels
 
         Dim ItmPivotTableStyle As IPivotTableStyle
 
-        ItmPivotTableStyle = CType(IPivotTable, IPivotTableStyle)
+        ItmPivotTableStyle = Me.IPivotTableStyle
         If ItmPivotTableStyle Is Nothing Then Return
 
-        ItmPivotTableStyle.Style = MyStyle
+        ItmPivotTableStyle.OnPivotTableStyleChanged(MyStyle)
     End Sub
 
     Private Sub OnRCBFontNamesChanged(
@@ -137,7 +137,7 @@ Partial Public Class PowerPanels
         Try
             Dim MyStyle As CellStyle
 
-            MyStyle = CType(PivotStyleField, CellStyle)
+            MyStyle = Me.SelectedStyle
             If MyStyle Is Nothing Then Return
 
             ' CSng throws on a blank or non-numeric size. The catch then leaves the style's
@@ -163,20 +163,20 @@ Partial Public Class PowerPanels
         Try
             Dim MyStyle As CellStyle
 
-            MyStyle = CType(PivotStyleField, CellStyle)
+            MyStyle = Me.SelectedStyle
             If MyStyle Is Nothing Then Return
 
             ' Only the first checked button in this order takes effect. With Bold and Italic
             ' both checked the font becomes Bold only, and Underline is ignored whenever Bold
             ' or Italic is checked.
             Select Case True
-                Case ToolBarButtonBoldText.Checked
+                Case RBBold.Checked
                     ' This Font constructor keeps the family and size of the current font and
                     ' replaces only its style.
                     MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Bold)
-                Case ToolBarButtonItalicText.Checked
+                Case RBItalic.Checked
                     MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Italic)
-                Case ToolBarButtonUnderlineText.Checked
+                Case RBUnderline.Checked
                     MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Underline)
                 Case Else
                     MyFont = New System.Drawing.Font(MyStyle.Font, FontStyle.Regular)

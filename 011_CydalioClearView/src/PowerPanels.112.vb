@@ -12,7 +12,7 @@ Partial Class PowerPanels
         If Me.mvarStyleFieldChanged Then Exit Sub
         If Me.mvarFirstPass Then Exit Sub
         Try
-            Dim aCellStyle As C1.Win.C1FlexGrid.CellStyle = CType(Me.MyCurrentStyle, C1.Win.C1FlexGrid.CellStyle)
+            Dim aCellStyle As C1.Win.C1FlexGrid.CellStyle = Me.SelectedStyle
             If aCellStyle Is Nothing Then Exit Sub
             'keep only one text effect button pressed
             Select Case True
@@ -39,7 +39,7 @@ Partial Class PowerPanels
             Select Case True
                 Case Me.RTBTextEffectFlat.Pressed
                     ' The effect is written only when it differs from the current one, but
-                    ' SetCurrentStyle runs either way.
+                    ' OnPivotTableStyleChanged runs either way.
                     If aCellStyle.TextEffect <> C1.Win.C1FlexGrid.TextEffectEnum.Flat Then
                         aCellStyle.TextEffect = C1.Win.C1FlexGrid.TextEffectEnum.Flat
                     End If
@@ -56,7 +56,7 @@ Partial Class PowerPanels
                         aCellStyle.TextEffect = C1.Win.C1FlexGrid.TextEffectEnum.Flat
                     End If
             End Select
-            Me.SetCurrentStyle(aCellStyle)
+            Me.OnPivotTableStyleChanged(aCellStyle)
         Catch ex As Exception
         End Try
     End Sub
@@ -69,7 +69,7 @@ Partial Class PowerPanels
         If Me.mvarFirstPass Then Exit Sub
         Dim aCellStyle As C1.Win.C1FlexGrid.CellStyle
         Try
-            aCellStyle = CType(Me.MyCurrentStyle, C1.Win.C1FlexGrid.CellStyle)
+            aCellStyle = Me.SelectedStyle
             If aCellStyle Is Nothing Then Exit Sub
             ' A sender that is neither colour button leaves both colours as they are, but the
             ' style is still passed to SetCurrentStyle.
@@ -79,7 +79,7 @@ Partial Class PowerPanels
                 Case MySender Is Me.RBBackColor
                     aCellStyle.BackColor = Me.RBBackColor.Color
             End Select
-            Me.SetCurrentStyle(aCellStyle)
+            Me.OnPivotTableStyleChanged(aCellStyle)
         Catch ex As Exception
         End Try
     End Sub
@@ -91,52 +91,52 @@ Partial Class PowerPanels
         If Me.mvarStyleFieldChanged Then Exit Sub
         If Me.mvarFirstPass Then Exit Sub
         Try
-            Dim aCellStyle As C1.Win.C1FlexGrid.CellStyle = CType(Me.MyCurrentStyle, C1.Win.C1FlexGrid.CellStyle)
+            Dim aCellStyle As C1.Win.C1FlexGrid.CellStyle = Me.SelectedStyle
             If aCellStyle Is Nothing Then Exit Sub
             'no vertical alignment pressed: take it from the style
-            If Not (Me.RTBAlignTop.Pressed OrElse Me.RTBAlignMiddle.Pressed OrElse Me.RTBAlignBottom.Pressed) Then
+            If Not (Me.RTBTop.Pressed OrElse Me.RTBMiddle.Pressed OrElse Me.RTBBottom.Pressed) Then
                 ' StringAlignment has only Near, Center and Far, so exactly one of the three
                 ' buttons ends up pressed and the others are released.
-                Me.RTBAlignTop.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Near)
-                Me.RTBAlignMiddle.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Center)
-                Me.RTBAlignBottom.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Far)
+                Me.RTBTop.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Near)
+                Me.RTBMiddle.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Center)
+                Me.RTBBottom.Pressed = (aCellStyle.StringFormat.LineAlignment = StringAlignment.Far)
             End If
             'no horizontal alignment pressed: take it from the style
-            If Not (Me.RTBAlignLeft.Pressed OrElse Me.RTBAlignCenter.Pressed OrElse Me.RTBAlignRight.Pressed) Then
-                Me.RTBAlignLeft.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Near)
-                Me.RTBAlignCenter.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Center)
-                Me.RTBAlignRight.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Far)
+            If Not (Me.RTBNear.Pressed OrElse Me.RTBCenter.Pressed OrElse Me.RTBFar.Pressed) Then
+                Me.RTBNear.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Near)
+                Me.RTBCenter.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Center)
+                Me.RTBFar.Pressed = (aCellStyle.StringFormat.Alignment = StringAlignment.Far)
             End If
             ' Vertical wins in the order top, middle, bottom and horizontal in the order left,
             ' center, right, so if two buttons in a group are pressed the first one counts. Middle
             ' with Right gives RightCenter. After the seeding above, each group has a pressed
             ' button, so TextAlign is always assigned.
-            If Me.RTBAlignTop.Pressed Then
-                If Me.RTBAlignLeft.Pressed Then
+            If Me.RTBTop.Pressed Then
+                If Me.RTBNear.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftTop
-                ElseIf Me.RTBAlignCenter.Pressed Then
+                ElseIf Me.RTBCenter.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterTop
-                ElseIf Me.RTBAlignRight.Pressed Then
+                ElseIf Me.RTBFar.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightTop
                 End If
-            ElseIf Me.RTBAlignMiddle.Pressed Then
-                If Me.RTBAlignLeft.Pressed Then
+            ElseIf Me.RTBMiddle.Pressed Then
+                If Me.RTBNear.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
-                ElseIf Me.RTBAlignCenter.Pressed Then
+                ElseIf Me.RTBCenter.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-                ElseIf Me.RTBAlignRight.Pressed Then
+                ElseIf Me.RTBFar.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
                 End If
-            ElseIf Me.RTBAlignBottom.Pressed Then
-                If Me.RTBAlignLeft.Pressed Then
+            ElseIf Me.RTBBottom.Pressed Then
+                If Me.RTBNear.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom
-                ElseIf Me.RTBAlignCenter.Pressed Then
+                ElseIf Me.RTBCenter.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterBottom
-                ElseIf Me.RTBAlignRight.Pressed Then
+                ElseIf Me.RTBFar.Pressed Then
                     aCellStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightBottom
                 End If
             End If
-            Me.SetCurrentStyle(aCellStyle)
+            Me.OnPivotTableStyleChanged(aCellStyle)
         Catch ex As Exception
         End Try
     End Sub

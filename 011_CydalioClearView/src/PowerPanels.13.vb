@@ -148,7 +148,7 @@ Partial Public Class PowerPanels
             Me.DistributionExplorer.Visible = True
         End If
 
-        Me.ExplorersPanel.ShowExplorer(Me.DistributionExplorer)
+        Me.ShowExplorer(Me.DistributionExplorer)
     End Sub
 
     Private Sub OnDistributionExplorer(ByVal MySender As System.Object, ByVal e As System.EventArgs)

@@ -24,7 +24,7 @@ Partial Public Class PowerPanels
                     MyDocument = CType(MyTabDocument, IBaseDocument)
                     ' Documents not yet saved to a file never match, so their tabs keep their
                     ' title.
-                    If MyDocument.SolutionFile IsNot Nothing AndAlso String.Equals(MyDocument.SolutionFile.FilePath, MySolutionFile.FilePath) Then
+                    If MyDocument.SolutionFile IsNot Nothing AndAlso String.Equals(MyDocument.SolutionFile.FullName, MySolutionFile.FullName) Then
                         If MySolutionFile.Name.Length > 35 Then
                             MyTabDocument.Text = MySolutionFile.Name.Substring(0, Math.Min(35, MySolutionFile.Name.Length)) & "..."
                         Else
@@ -79,7 +79,7 @@ Partial Public Class PowerPanels
         Dim MyDialogSave As New DialogSave(MySender2, MyDocument.CurrentSolution)
 
         Try
-            MyDialogSave.ShowSaveDialog(Me)
+            MyDialogSave.ShowDialog(Me)
             MySolutionFile = MyDialogSave.SolutionFile
             ' With no file from the dialog, nothing is saved or added to the solution.
             If MySolutionFile IsNot Nothing Then
@@ -132,9 +132,9 @@ Partial Public Class PowerPanels
         Try
             ' Save As always shows the dialog, prefilled with the current name when there is one.
             If MyDocument.SolutionFile IsNot Nothing Then
-                MyDialogSave.TextBoxName.Text = MyDocument.SolutionFile.Name
+                MyDialogSave.txtName.Text = MyDocument.SolutionFile.Name
             End If
-            MyDialogSave.ShowSaveDialog(Me)
+            MyDialogSave.ShowDialog(Me)
             MySolutionFile = MyDialogSave.SolutionFile
             If MySolutionFile IsNot Nothing Then
                 MyDocument.Save(MySolutionFile)
@@ -168,7 +168,7 @@ Partial Public Class PowerPanels
                 DockingTabFill.TabPages.Clear()
             End If
             ' Runs even when no tab was open.
-            Me.OnLeaveActiveDocument(Nothing, EventArgs.Empty)
+            Me.DockingTabFill_SelectedIndexChanged(Nothing, EventArgs.Empty)
         Catch ex As Exception
 
         End Try

@@ -97,7 +97,7 @@ Partial Public Class PowerPanels
         End If
         ' The explorer is shown before its styles are initialised for this graph, with the
         ' legend selected.
-        ExplorersManager.ShowExplorer(GetGraphStyleExplorer())
+        Me.ShowExplorer(GetGraphStyleExplorer())
         ' DirectCast requires the explorer to be a GraphStylesExplorer and raises otherwise.
         DirectCast(GetGraphStyleExplorer(), GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Legend)
     End Sub

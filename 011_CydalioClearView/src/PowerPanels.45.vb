@@ -155,9 +155,9 @@ Partial Public Class PowerPanels
 
         If Not StylesExplorer.Visible Then
             StylesExplorer.Visible = True
-            DockingExplorers.ShowExplorer(StylesExplorer)
+            Me.ShowExplorer(StylesExplorer)
         Else
-            DockingExplorers.ShowExplorer(StylesExplorer)
+            Me.ShowExplorer(StylesExplorer)
         End If
 
         ' ChartArea maps to tab 0, PlotArea to 1 and Legend to 2; any other sender keeps the

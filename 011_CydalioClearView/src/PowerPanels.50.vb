@@ -43,7 +43,7 @@ Partial Public Class PowerPanels
 			Me.Graph3DStylesExplorer.MoveOnScreen(True)
 		End If
 
-		Me.DockingManager.ShowExplorer(Me.Graph3DStylesExplorer)
+		Me.ShowExplorer(Me.Graph3DStylesExplorer)
 
 		' Styles are loaded for the chart as a whole, not one element.
 		Me.Graph3DStylesExplorer.InitialiseStyles(Graph3D, PivotGraphSelectedStyleEnum.Chart)
@@ -51,4 +51,12 @@ Partial Public Class PowerPanels
 	End Sub
 #End Region
 
+	''' <summary>
+	''' Shows an explorer: its page in the right docking tab is made visible and selected.
+	''' </summary>
+	Friend Sub ShowExplorer(ByVal MyExplorer As C1.Win.C1Command.C1DockingTabPage)
+		If MyExplorer Is Nothing Then Return
+		MyExplorer.Visible = True
+		Me.DockingTabRight.SelectedTab = MyExplorer
+	End Sub
 End Class

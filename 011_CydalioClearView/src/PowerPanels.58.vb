@@ -150,7 +150,7 @@ Partial Public Class PowerPanels
 
 			DockingTabFill.TabPages.Add(DockMultiControl)
 			DockingTabFill.SelectedTab = DockMultiControl
-			Me.AddRecentFile(MySolutionFile.FileName)
+			Me.UpdateRecentDocumentList(MySolutionFile.FullName)
 			IsDocumentChanged = False
 			DockMultiControl.Focus()
 		End If

@@ -22,15 +22,15 @@ Partial Public Class PowerPanels
             Me.PrintDocument()
         End Sub
         Private Sub PrintDocument()
-            If Current Is Nothing Then Return
+            If Me.CurrentDocument Is Nothing Then Return
             Dim m_printDoc As CVPrintDocument
             Dim imgLogo As Bitmap
             Dim xr2 As CVReportSheet
             Dim myControl As Control
             Try
-                Dim rpt As DockMultiReport = TryCast(Current, DockMultiReport)
+                Dim rpt As DockMultiReport = TryCast(Me.CurrentDocument, DockMultiReport)
                 If rpt.CopyVisibleListCount = 0 Then Return
-                xr2 = CType(rpt.WorkingSheet, CVReportSheet)
+                xr2 = CType(rpt.CurrentSheet, CVReportSheet)
                 If xr2 Is Nothing Then Return
                 If xr2.Controls.Count <= 0 Then Return
 
@@ -69,4 +69,10 @@ Partial Public Class PowerPanels
 
 #End Region
 
+        ''' <summary>
+        ''' Takes the page layout the ribbon shows as the settings the print documents use.
+        ''' </summary>
+        Private Sub PagesetOK()
+            Me.mvarCVPageSettings = Me.GetCVPageSettings()
+        End Sub
 End Class

@@ -63,7 +63,7 @@ Partial Public Class PowerPanels
         If MySender Is Nothing OrElse MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonToggleButton) Then Exit Sub
         Dim MyButton As C1.Win.C1Ribbon.RibbonToggleButton = DirectCast(MySender, C1.Win.C1Ribbon.RibbonToggleButton)
         If MyButton.Tag Is Nothing OrElse MyButton.Tag.GetType IsNot GetType(CVPaperSize) Then Exit Sub
-        PageSettings.PaperSize = DirectCast(MyButton.Tag, CVPaperSize).PaperSize
+        Me.CVPageSettings.PaperSize = DirectCast(MyButton.Tag, CVPaperSize).PaperSize
     End Sub
 
     Private Sub OnRBOrientation(ByVal MySender As Object, ByVal e As System.EventArgs)
@@ -72,13 +72,13 @@ Partial Public Class PowerPanels
         ' Always True, so this only tests which button raised the event. Any other sender leaves
         ' the orientation unchanged.
         If MyIsLandscape = (MySender Is rbPortrait) Then
-            PageSettings.Landscape = False
+            Me.CVPageSettings.Landscape = False
         ElseIf MyIsLandscape = (MySender Is rbLandScape) Then
-            PageSettings.Landscape = True
+            Me.CVPageSettings.Landscape = True
         End If
         ' Both buttons are set from the stored setting so that exactly one stays pressed.
-        rbPortrait.Pressed = Not PageSettings.Landscape
-        rbLandScape.Pressed = PageSettings.Landscape
+        rbPortrait.Pressed = Not Me.CVPageSettings.Landscape
+        rbLandScape.Pressed = Me.CVPageSettings.Landscape
     End Sub
 
 #End Region
