@@ -42,7 +42,7 @@ Namespace BIAnalysis.RankStability
         End Function
 
 
-        Public ReadOnly Property Item(ByVal Mykey As String) As RankQuadrantGraphQuery
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As RankQuadrantGraphQuery
             Get
                 If Me.Count <= 0 Then Return Nothing
                 If Me.Count > 0 Then

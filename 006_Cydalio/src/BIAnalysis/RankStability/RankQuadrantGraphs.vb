@@ -37,7 +37,7 @@ Namespace BIAnalysis.RankStability
             Return ReturnValue
         End Function
 
-        Public ReadOnly Property Item(ByVal Mykey As String) As RankQuadrantGraph
+        Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As RankQuadrantGraph
             Get
                 If Me.Count <= 0 Then Return Nothing
                 If Me.Count > 0 Then

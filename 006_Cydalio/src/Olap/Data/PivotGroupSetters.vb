@@ -63,7 +63,7 @@ Namespace Olap.Data
         ''' Returns the first setter whose UniqueName matches ignoring case, or Nothing if none
         ''' does. MyKey must not be Nothing.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal MyKey As String) As PivotGroupSetter
+        Default Public Overloads ReadOnly Property Item(ByVal MyKey As String) As PivotGroupSetter
             Get
                 If Me.Count <= 0 Then Return Nothing
                 Dim tmpitem As PivotGroupSetter
@@ -87,7 +87,7 @@ Namespace Olap.Data
         ''' Both names compare case-sensitively here, unlike the one-key lookup, matching the rule
         ''' Add uses for duplicates.
         ''' </summary>
-        Default Public ReadOnly Property Item(ByVal MyKey As String, ByVal MyMeasureName As String) As PivotGroupSetter
+        Default Public Overloads ReadOnly Property Item(ByVal MyKey As String, ByVal MyMeasureName As String) As PivotGroupSetter
             Get
                 If Me.Count <= 0 Then Return Nothing
                 Dim tmpitem As PivotGroupSetter

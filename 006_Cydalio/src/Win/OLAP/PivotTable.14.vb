@@ -179,7 +179,7 @@ Namespace Win.OLAP
 
             ' Clicks are passed on only in pivot or snapshot mode, and only when there is a query
             ' or snapshot to act on. Other modes and other buttons, such as middle, are ignored.
-            If Me.UsageMode = Solutions.QueryUsageMode.PivotTable Then
+            If Me.QueryUsageMode = Solutions.QueryUsageMode.PivotTable Then
                 If Me.CurrentQuery Is Nothing Then Exit Sub
 
                 MyAction = EventArgs.Button 'remember which button was press before the mouse button come up
@@ -188,7 +188,7 @@ Namespace Win.OLAP
                 ElseIf MyAction = Windows.Forms.MouseButtons.Left Then
                     Call Me.OnGridLeftMouseUp(EventArgs)
                 End If
-            ElseIf Me.UsageMode = Solutions.QueryUsageMode.SnapshotAnalysis Then
+            ElseIf Me.QueryUsageMode = Solutions.QueryUsageMode.SnapshotAnalysis Then
                 If Me.CurrentSnapshot Is Nothing Then Exit Sub
 
                 MyAction = EventArgs.Button

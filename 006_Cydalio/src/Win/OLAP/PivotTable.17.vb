@@ -146,13 +146,13 @@ Partial Public MustInherit Class PivotTable
         ' Styles of the measures follow the data cells style
         If String.Equals(MyNewStyle.Name, "DataStyle") Then
 
-            If Not Me.Measures Is Nothing AndAlso Me.Measures.Count > 0 Then
+            If Not Me.PivotMeasures Is Nothing AndAlso Me.PivotMeasures.Count > 0 Then
 
                 Me.BeginUpdate()
 
                 ' Every measure with a grid style is overwritten with the data cell look, so
                 ' earlier per-measure looks are lost.
-                For Each _measure As PivotMeasure In Me.Measures
+                For Each _measure As PivotMeasure In Me.PivotMeasures
                     ' Get measure style
                     _ct = Me.Styles.Item(_measure.StylePathName)
                     If Not _ct Is Nothing Then
@@ -176,10 +176,10 @@ Partial Public MustInherit Class PivotTable
         ' When selecting measure column
         If MyNewStyle.Name.StartsWith("[Measures]") Then
 
-            If Not Me.Measures Is Nothing AndAlso Me.Measures.Count > 0 Then
+            If Not Me.PivotMeasures Is Nothing AndAlso Me.PivotMeasures.Count > 0 Then
 
                 ' Get measure
-                Dim _colMeasure As PivotMeasure = Me.Measures.Item(MyNewStyle.Name)
+                Dim _colMeasure As PivotMeasure = Me.PivotMeasures.Item(MyNewStyle.Name)
 
                 If Not _colMeasure Is Nothing Then
                     _colMeasure.StyleString = MyNewStyle.BuildString()

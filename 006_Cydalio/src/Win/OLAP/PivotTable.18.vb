@@ -286,7 +286,7 @@ Namespace Win.OLAP
             End If
 
             'Measures
-            If Me.Measures IsNot Nothing AndAlso Me.Measures.Count > 0 Then
+            If Me.PivotMeasures IsNot Nothing AndAlso Me.PivotMeasures.Count > 0 Then
                 sLoc = New Cydalio.Common.Strings.CVStrings
 
                 ' Names are collected here and removed in a later loop, so Me.Styles is not
@@ -303,7 +303,7 @@ Namespace Win.OLAP
                 ' as a string. That way a change made to the style on the grid since the last call
                 ' survives the rebuild below. A measure with no grid style of its own keeps the
                 ' Style string it already had.
-                For Each nMeasure In Me.Measures
+                For Each nMeasure In Me.PivotMeasures
                     oCellStyle = Me.Styles(nMeasure.Name)
                     If oCellStyle IsNot Nothing Then
                         nMeasure.Style = oCellStyle.BuildString()
@@ -323,7 +323,7 @@ Namespace Win.OLAP
                 ' passes IsValidStyle is restored as it is. Anything else is replaced by a copy of
                 ' DataStyle, and that copy is written back to the measure, so the next call
                 ' restores it directly.
-                For Each oMeasure In Me.Measures
+                For Each oMeasure In Me.PivotMeasures
                     If Not String.IsNullOrEmpty(oMeasure.Style) AndAlso Me.IsValidStyle(oMeasure.Style) Then
                         oCellStyle = Me.Styles.Add(oMeasure.Name)
                         oCellStyle.ParseString(oMeasure.Style)

@@ -187,16 +187,16 @@ Namespace Win.OLAP
                 End If
             End If
 
-            ' A string key is only resolved while Measures is set. Otherwise the method returns
+            ' A string key is only resolved while PivotMeasures is set. Otherwise the method returns
             ' String.Empty rather than "Data Cells".
-            If MyStyle.GetType Is GetType(String) AndAlso Me.Measures IsNot Nothing Then
+            If MyStyle.GetType Is GetType(String) AndAlso Me.PivotMeasures IsNot Nothing Then
                 strCurrentStyleName = CStr(MyStyle)
                 MyCellStyle = Me.Styles(strCurrentStyleName)
                 ' The same key must name both a grid style and a measure. If either lookup is
                 ' missing, the result is "Data Cells". For example, a key with a style but no
                 ' measure still gives "Data Cells".
-                If MyCellStyle IsNot Nothing AndAlso Me.Measures(strCurrentStyleName) IsNot Nothing Then
-                    Return Me.Measures(strCurrentStyleName).Caption
+                If MyCellStyle IsNot Nothing AndAlso Me.PivotMeasures(strCurrentStyleName) IsNot Nothing Then
+                    Return Me.PivotMeasures(strCurrentStyleName).Caption
                 Else
                     Return "Data Cells"
                 End If

@@ -218,7 +218,7 @@ Partial Public MustInherit Class PivotTable
 
             ' In Query mode the count comes from the live result. Any other mode reads StaticData.
             ' A missing result, missing data or missing axis gives 0.
-            bol1 = Me.UsageMode = QueryUsageMode.Query
+            bol1 = Me.QueryUsageMode = QueryUsageMode.Query
 
             If bol1 Then
                 bol2 = Me.QueryResult Is Nothing
@@ -252,7 +252,7 @@ Partial Public MustInherit Class PivotTable
             Dim mvarReturnValue As Integer
             Dim bol1, bol2 As Boolean
 
-            bol1 = Me.UsageMode = QueryUsageMode.Query
+            bol1 = Me.QueryUsageMode = QueryUsageMode.Query
 
             If bol1 Then
                 bol2 = Me.QueryResult Is Nothing

@@ -22,7 +22,7 @@ Namespace Win.OLAP
 
         Public ReadOnly Property FixedRowCount As Integer
             Get
-                If UsageMode = QueryUsageMode.DataCenterView Then
+                If QueryUsageMode = QueryUsageMode.DataCenterView Then
                     If DataPivot Is Nothing Then
                         Return 0
                     End If
@@ -56,7 +56,7 @@ Namespace Win.OLAP
 
         Public ReadOnly Property FixedColCount As Integer
             Get
-                If UsageMode = QueryUsageMode.DataCenterView Then
+                If QueryUsageMode = QueryUsageMode.DataCenterView Then
                     If DataPivot Is Nothing Then
                         Return 0
                     End If
@@ -160,7 +160,7 @@ Namespace Win.OLAP
             Get
                 ' The measure axis comes from DataPivot in DataCenterView and from StaticPivot
                 ' otherwise. Without that pivot it is NoAxis.
-                If UsageMode = QueryUsageMode.DataCenterView Then
+                If QueryUsageMode = QueryUsageMode.DataCenterView Then
                     If DataPivot Is Nothing Then
                         Return PivotAxisIndex.NoAxis
                     Else

@@ -42,7 +42,7 @@ Public Class SparkLineDatas
     ''' Looks up by UniqueName, ignoring case. Returns Nothing on an empty list or when no name
     ''' matches.
     ''' </summary>
-    Default Public Shadows ReadOnly Property Item(ByVal Mykey As String) As SparkLineData
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As SparkLineData
         Get
             Dim MyCategory As SparkLineData
             If Me.Count > 0 Then
