@@ -145,14 +145,14 @@ Partial Public Class PowerPanels
         If Not CurrentGraph Is Nothing Then
             InitialiseGraph2DMenus(CurrentGraph)
 
-            If GraphStylesExplorer1.Visible Then
-                CType(GraphStylesExplorer1, GraphStylesExplorer).InitialiseStyles(CurrentGraph, PivotGraphSelectedStyleEnum.Chart)
+            If Graph2DStylesExplorer.Visible Then
+                CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(CurrentGraph, PivotGraphSelectedStyleEnum.Chart)
             End If
         Else
             ' When the graph goes away, its style explorer is closed and the default explorer
             ' takes its place, so no styles are shown for a graph that is gone.
-            If GraphStylesExplorer1.Visible Then
-                GraphStylesExplorer1.Visible = False
+            If Graph2DStylesExplorer.Visible Then
+                Graph2DStylesExplorer.Visible = False
                 ActivateExplorer(DefaultExplorer)
             End If
         End If
@@ -160,12 +160,12 @@ Partial Public Class PowerPanels
         If Not CurrentGraph3D Is Nothing Then
             InitialiseGraph3DMenus(CurrentGraph3D)
 
-            If Graph3DStylesExplorer1.Visible Then
-                CType(Graph3DStylesExplorer1, Graph3DStylesExplorer).InitialiseStyles(CurrentGraph3D, PivotGraphSelectedStyleEnum.Chart)
+            If Graph3DStylesExplorer.Visible Then
+                CType(Graph3DStylesExplorer, Graph3DStylesExplorer).InitialiseStyles(CurrentGraph3D, PivotGraphSelectedStyleEnum.Chart)
             End If
         Else
-            If Graph3DStylesExplorer1.Visible Then
-                Graph3DStylesExplorer1.Visible = False
+            If Graph3DStylesExplorer.Visible Then
+                Graph3DStylesExplorer.Visible = False
                 ActivateExplorer(DefaultExplorer)
             End If
         End If

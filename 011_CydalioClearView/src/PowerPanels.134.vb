@@ -66,7 +66,7 @@ Partial Public Class PowerPanels
 
         Select Case True
 
-            Case MySender Is Me.mipWindowMain
+            Case MySender Is Me.RSBNewWindow
 
                 bDocument = Me.CurrentDocument
 
@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
 
                 End If
 
-            Case MySender Is Me.RBNewWindowActive
+            Case MySender Is Me.RBNewWindowActiveReport
 
                 poDocument = Me.CurrentDocument
 
@@ -158,9 +158,9 @@ Partial Public Class PowerPanels
                     ReportSheetHost = New DockMultiReport(roIForm, eReportSheetTypes)
                     ReportSheetHost.Text = "New Report"
 
-                    Me.CurrentSheetPanelHost.Controls.Add(ReportSheetHost)
+                    Me.DockingTabFill.Controls.Add(ReportSheetHost)
 
-                    Me.CurrentSheetPanelHost.ActiveControl = ReportSheetHost
+                    Me.DockingTabFill.SelectedTab = ReportSheetHost
 
                     IsDocumentChanged = False
 
@@ -212,11 +212,11 @@ Partial Public Class PowerPanels
         Select Case True
 
             ' The ribbon button and the menu item share the whole-document refresh.
-            Case MySender Is Me.RBRefresh OrElse MySender Is Me.mstMenuRefresh
+            Case MySender Is Me.RSBRefresh OrElse MySender Is Me.RBRefreshDocument
 
                 roBCSysDoc.Refresh()
 
-            Case MySender Is Me.RBRefreshActiveSheet
+            Case MySender Is Me.RBRefreshSheet
 
                 roCV = Me.CurrentSheet
 
@@ -224,7 +224,7 @@ Partial Public Class PowerPanels
 
                 roCV.Refresh()
 
-            Case MySender Is Me.RBRefreshActivePanel
+            Case MySender Is Me.RBRefreshPanel
 
                 roCVActive = Me.CurrentSheet
 
@@ -252,7 +252,7 @@ Partial Public Class PowerPanels
             CommentExplorer.Visible = True
         End If
 
-        Me.roDockExplorers.ActiveControl = CommentExplorer
+        Me.ShowExplorer(CommentExplorer)
 
         ' Runs after the explorer is made visible and active.
         CommentExplorer.InitialiseControlState(False)
@@ -267,8 +267,8 @@ Partial Public Class PowerPanels
     Private Sub OnRBSolutionsExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
 
         If Not mvarFirstPass Then
-            ' The explorer's parent, the container docked in roDockWindow, is what gets shown.
-            Me.roDockWindow.ShowWindow(Me.SolutionExplorer.Parent)
+            ' The navigation bar shows the explorer's panel.
+            Me.ObjectExplorer.SelectedPanel = Me.C1PanelSolutions
         End If
 
     End Sub
@@ -276,7 +276,7 @@ Partial Public Class PowerPanels
     Private Sub OnRBReportingServicesExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
 
         If Not mvarFirstPass Then
-            Me.roDockWindow.ShowWindow(Me.ReportingServices.Parent)
+            Me.ObjectExplorer.SelectedPanel = Me.C1PanelReportingServices
         End If
 
     End Sub
@@ -304,13 +304,13 @@ Partial Public Class PowerPanels
         ' nothing.
         Select Case True
 
-            Case MySender Is Me.RBRenameActivePanel OrElse MySender Is Me.mstMenuRenameActivePanel
+            Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
                 ' Panel rename always targets the first panel of the sheet, not the current
                 ' panel.
                 lsOldName = roBCSysDoc.Sheet.ReportSheet.Panels(0).PanelText
 
-            Case MySender Is Me.RBRenameDocument
+            Case MySender Is Me.RBRenameSheet
 
                 lsOldName = roBCSysDoc.Sheet.Text
 
@@ -342,11 +342,11 @@ Partial Public Class PowerPanels
 
                 Select Case True
 
-                    Case MySender Is Me.RBRenameActivePanel OrElse MySender Is Me.mstMenuRenameActivePanel
+                    Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
                         roBCSysDoc.Sheet.ReportSheet.Panels(0).PanelText = lsNewName
 
-                    Case MySender Is Me.RBRenameDocument
+                    Case MySender Is Me.RBRenameSheet
 
                         roBCSysDoc.Sheet.Text = lsNewName
 

@@ -74,11 +74,11 @@ Partial Public Class PowerPanels
         ' The sender is matched by reference to the ribbon buttons. Any other sender leaves the
         ' node size unchanged, but the page is still refreshed.
         Select Case True
-            Case MySender Is RBNodeSizeSmall
+            Case MySender Is RBStartPageNodeSizeSmall
                 DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Small
-            Case MySender Is RBNodeSizeMedium
+            Case MySender Is RBStartPageNodeSizeMedium
                 DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Medium
-            Case MySender Is RBNodeSizeLarge
+            Case MySender Is RBStartPageNodeSizeLarge
                 DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Large
         End Select
 

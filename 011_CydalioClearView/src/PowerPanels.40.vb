@@ -31,36 +31,36 @@ Partial Public Class PowerPanels
             Case MySender Is RTBHeaderVisible
                 graph.Header.Visible = Not graph.Header.Visible
 
-            Case MySender Is RBHeaderNorth
+            Case MySender Is RTBHeaderCompassNorth
                 graph.Header.Compass = C1.Win.C1Chart.CompassEnum.North
 
-            Case MySender Is RBHeaderSouth
+            Case MySender Is RTBHeaderCompassSouth
                 graph.Header.Compass = C1.Win.C1Chart.CompassEnum.South
 
-            Case MySender Is RBHeaderEast
+            Case MySender Is RTBHeaderCompassEast
                 graph.Header.Compass = C1.Win.C1Chart.CompassEnum.East
 
-            Case MySender Is RBHeaderWest
+            Case MySender Is RTBHeaderCompassWest
                 graph.Header.Compass = C1.Win.C1Chart.CompassEnum.West
 
-            Case MySender Is RMHeaderPosition
+            Case MySender Is RMGraphHeader
 
             Case MySender Is RTBFooterVisible
                 graph.Footer.Visible = Not graph.Footer.Visible
 
-            Case MySender Is RBFooterNorth
+            Case MySender Is RTBFooterCompassNorth
                 graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.North
 
-            Case MySender Is RBFooterSouth
+            Case MySender Is RTBFooterCompassSouth
                 graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.South
 
-            Case MySender Is RBFooterEast
+            Case MySender Is RTBFooterCompassEast
                 graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.East
 
-            Case MySender Is RBFooterWest
+            Case MySender Is RTBFooterCompassWest
                 graph.Footer.Compass = C1.Win.C1Chart.CompassEnum.West
 
-            Case MySender Is RMFooterPosition
+            Case MySender Is RMGraphFooter
 
         End Select
 
@@ -88,15 +88,15 @@ Partial Public Class PowerPanels
 
         Select Case True
 
-            Case MySender Is RTBHeaderText
+            Case MySender Is RTBGraph2DHeader
                 ' Text typed while the header is hidden is dropped. The header keeps its old
                 ' text when shown again.
                 If Not graph.Header.Visible Then Exit Sub
-                graph.Header.Text = RTBHeaderText.Text
+                graph.Header.Text = RTBGraph2DHeader.Text
 
-            Case MySender Is RTBFooterText
+            Case MySender Is RTBGraph2DFooter
                 If Not graph.Footer.Visible Then Exit Sub
-                graph.Footer.Text = RTBFooterText.Text
+                graph.Footer.Text = RTBGraph2DFooter.Text
 
         End Select
 
@@ -116,20 +116,20 @@ Partial Public Class PowerPanels
 
         ' Both branches end with the styles tab selected. Only a hidden tab is made visible
         ' first.
-        If Not DTPGraphStyles.TabVisible Then
+        If Not Graph2DStylesExplorer.TabVisible Then
 
-            DTPGraphStyles.TabVisible = True
-            DTExplorers.SelectedTab = DTPGraphStyles
+            Graph2DStylesExplorer.TabVisible = True
+            DockingTabRight.SelectedTab = Graph2DStylesExplorer
 
         Else
 
-            DTExplorers.SelectedTab = DTPGraphStyles
+            DockingTabRight.SelectedTab = Graph2DStylesExplorer
 
         End If
 
         ' The enum value decides which element the explorer edits. The footer handler passes
         ' Footer.
-        CType(DTPGraphStyles, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Header)
+        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Header)
 
     End Sub
 
@@ -141,18 +141,18 @@ Partial Public Class PowerPanels
 
         If graph Is Nothing Then Exit Sub
 
-        If Not DTPGraphStyles.TabVisible Then
+        If Not Graph2DStylesExplorer.TabVisible Then
 
-            DTPGraphStyles.TabVisible = True
-            DTExplorers.SelectedTab = DTPGraphStyles
+            Graph2DStylesExplorer.TabVisible = True
+            DockingTabRight.SelectedTab = Graph2DStylesExplorer
 
         Else
 
-            DTExplorers.SelectedTab = DTPGraphStyles
+            DockingTabRight.SelectedTab = Graph2DStylesExplorer
 
         End If
 
-        CType(DTPGraphStyles, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Footer)
+        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Footer)
 
     End Sub
 

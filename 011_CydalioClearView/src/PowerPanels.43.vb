@@ -16,7 +16,7 @@ Partial Public Class PowerPanels
         If mvarFiregraph Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        oGraph = CType(Me.PivotGraph, PivotGraph)
         If oGraph Is Nothing Then Exit Sub
 
         ' Setting the flag makes any handler that checks mvarFiregraph exit while opacity is
@@ -27,11 +27,11 @@ Partial Public Class PowerPanels
             If oGraph.ChartGroups.Group0.ChartData.SeriesList.Count > 0 Then
                 For Each oSeries As ChartDataSeries In oGraph.ChartGroups.Group0.ChartData.SeriesList
                     ' Every series gets the same opacity as the 3-D chart area.
-                    oSeries.FillStyle.Opacity = CDbl(rnbFillStyle.Value)
+                    oSeries.FillStyle.Opacity = CDbl(RNBGraph2DAlpha.Value)
                 Next
             End If
 
-            If Not oGraph.Chart3D Is Nothing Then oGraph.Chart3D.ChartArea.Style.Opacity = CDbl(rnbFillStyle.Value)
+            If Not oGraph.Chart3D Is Nothing Then oGraph.Chart3D.ChartArea.Style.Opacity = CDbl(RNBGraph2DAlpha.Value)
         Catch ex As Exception
         End Try
 
@@ -48,7 +48,7 @@ Partial Public Class PowerPanels
         If mvarFirstPass = True Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        oGraph = CType(Me.PivotGraph, PivotGraph)
         If oGraph Is Nothing Then Exit Sub
 
         ' Pie charts ignore all rotation input; the stored settings are left unchanged too.
@@ -58,11 +58,11 @@ Partial Public Class PowerPanels
         ' changes no setting but still reapplies the stored rotation below.
         Select Case True
             Case MySender Is Me.rnbRotationX
-                Me.CurrentGraphControl.Settings.Chart3D.View.RotationX = CInt(rnbRotationX.Value)
+                Me.PivotGraph.Settings.Chart3D.View.RotationX = CInt(rnbRotationX.Value)
             Case MySender Is Me.rnbRotationY
-                Me.CurrentGraphControl.Settings.Chart3D.View.RotationY = CInt(rnbRotationY.Value)
+                Me.PivotGraph.Settings.Chart3D.View.RotationY = CInt(rnbRotationY.Value)
             Case MySender Is Me.rnbRotationZ
-                Me.CurrentGraphControl.Settings.Chart3D.View.RotationZ = CInt(rnbRotationZ.Value)
+                Me.PivotGraph.Settings.Chart3D.View.RotationZ = CInt(rnbRotationZ.Value)
         End Select
 
         ' All three stored angles are copied, so the live 3-D view always matches the settings,
@@ -83,7 +83,7 @@ Partial Public Class PowerPanels
         If mvarFirstPass = True Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        oGraph = CType(Me.PivotGraph, PivotGraph)
         If oGraph Is Nothing Then Exit Sub
 
         oGraph.Chart.ChartGroups(0).UseVisualEffects = rcbVisualEffectsEnable.Checked
@@ -101,7 +101,7 @@ Partial Public Class PowerPanels
         If mvarFiregraph Then Exit Sub
         If MySender Is Nothing Then Exit Sub
 
-        oGraph = CType(Me.CurrentGraphControl, PivotGraph)
+        oGraph = CType(Me.PivotGraph, PivotGraph)
         If oGraph Is Nothing Then Exit Sub
 
         ' While visual effects are off, slider changes are dropped rather than stored, so turning

@@ -25,7 +25,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        mvarPivotGraph = CType(ActivatePowerPanel(), PivotGraph)
+        mvarPivotGraph = CType(Me.PivotGraph, PivotGraph)
         If mvarPivotGraph Is Nothing Then Exit Sub
 
         ' Only the first chart group is read or changed; if it is hidden, the buttons keep their
@@ -34,37 +34,37 @@ Partial Public Class PowerPanels
 
         ' All six are cleared so that only the values read back from the chart below decide which
         ' buttons end up pressed.
-        RTBVisualEffectsGradient1.Pressed = False
-        RTBVisualEffectsGradient2.Pressed = False
-        RTBVisualEffectsGradient3.Pressed = False
-        RTBVisualEffectsShape1.Pressed = False
-        RTBVisualEffectsShape2.Pressed = False
-        RTBVisualEffectsShape3.Pressed = False
+        RTBVisualEffectsGradientSimple.Pressed = False
+        RTBVisualEffectsGradientTriangle.Pressed = False
+        RTBVisualEffectsGradientSigmeBell.Pressed = False
+        RTBVisualEffectsShapeRectangle.Pressed = False
+        RTBVisualEffectsShapeEllipse.Pressed = False
+        RTBVisualEffectsShapeEdge.Pressed = False
 
         Select Case True
-            Case MySender Is RTBVisualEffectsGradient1
+            Case MySender Is RTBVisualEffectsGradientSimple
                 ' Assigning only on change leaves the chart untouched when an already active
                 ' button is clicked again.
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(0, LightGradientEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(0, LightGradientEnum)
                 End If
-            Case MySender Is RTBVisualEffectsGradient2
+            Case MySender Is RTBVisualEffectsGradientTriangle
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(1, LightGradientEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(1, LightGradientEnum)
                 End If
-            Case MySender Is RTBVisualEffectsGradient3
+            Case MySender Is RTBVisualEffectsGradientSigmeBell
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient <> CType(2, LightGradientEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient = CType(2, LightGradientEnum)
                 End If
-            Case MySender Is RTBVisualEffectsShape1
+            Case MySender Is RTBVisualEffectsShapeRectangle
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(0, LightShapeEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(0, LightShapeEnum)
                 End If
-            Case MySender Is RTBVisualEffectsShape2
+            Case MySender Is RTBVisualEffectsShapeEllipse
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(1, LightShapeEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(1, LightShapeEnum)
                 End If
-            Case MySender Is RTBVisualEffectsShape3
+            Case MySender Is RTBVisualEffectsShapeEdge
                 If mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape <> CType(2, LightShapeEnum) Then
                     mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape = CType(2, LightShapeEnum)
                 End If
@@ -75,20 +75,20 @@ Partial Public Class PowerPanels
         ' outside 0 to 2 leaves that group with no button pressed.
         Select Case CInt(mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightGradient)
             Case 0
-                RTBVisualEffectsGradient1.Pressed = True
+                RTBVisualEffectsGradientSimple.Pressed = True
             Case 1
-                RTBVisualEffectsGradient2.Pressed = True
+                RTBVisualEffectsGradientTriangle.Pressed = True
             Case 2
-                RTBVisualEffectsGradient3.Pressed = True
+                RTBVisualEffectsGradientSigmeBell.Pressed = True
         End Select
 
         Select Case CInt(mvarPivotGraph.ChartGroups.ChartGroupsCollection(0).VisualEffectsData.LightShape)
             Case 0
-                RTBVisualEffectsShape1.Pressed = True
+                RTBVisualEffectsShapeRectangle.Pressed = True
             Case 1
-                RTBVisualEffectsShape2.Pressed = True
+                RTBVisualEffectsShapeEllipse.Pressed = True
             Case 2
-                RTBVisualEffectsShape3.Pressed = True
+                RTBVisualEffectsShapeEdge.Pressed = True
         End Select
 
     End Sub
@@ -150,29 +150,29 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        mvarPivotGraph = CType(ActivatePowerPanel(), PivotGraph)
+        mvarPivotGraph = CType(Me.PivotGraph, PivotGraph)
         If mvarPivotGraph Is Nothing Then Exit Sub
 
-        If Not StylesExplorer.Visible Then
-            StylesExplorer.Visible = True
-            Me.ShowExplorer(StylesExplorer)
+        If Not Graph2DStylesExplorer.Visible Then
+            Graph2DStylesExplorer.Visible = True
+            Me.ShowExplorer(Graph2DStylesExplorer)
         Else
-            Me.ShowExplorer(StylesExplorer)
+            Me.ShowExplorer(Graph2DStylesExplorer)
         End If
 
         ' ChartArea maps to tab 0, PlotArea to 1 and Legend to 2; any other sender keeps the
         ' current tab.
         Select Case True
             Case MySender Is RGGraphChartArea
-                StylesExplorer.TabControl.SelectedIndex = 0
+                Graph2DStylesExplorer.TabControl.SelectedIndex = 0
             Case MySender Is RGGraphPlotArea
-                StylesExplorer.TabControl.SelectedIndex = 1
+                Graph2DStylesExplorer.TabControl.SelectedIndex = 1
             Case MySender Is RGGraphLegend
-                StylesExplorer.TabControl.SelectedIndex = 2
+                Graph2DStylesExplorer.TabControl.SelectedIndex = 2
         End Select
 
         ' The Chart style is passed whichever tab was selected.
-        CType(StylesExplorer, GraphStylesExplorer).InitialiseStyles(mvarPivotGraph, PivotGraphSelectedStyleEnum.Chart)
+        CType(Graph2DStylesExplorer, GraphStylesExplorer).InitialiseStyles(mvarPivotGraph, PivotGraphSelectedStyleEnum.Chart)
     End Sub
 #End Region
 #End Region

@@ -58,8 +58,8 @@ Partial Public Class PowerPanels
 
         ' CType passes Nothing through but throws if the active panel or editor is of another
         ' type.
-        smartPanel = CType(Me.ActivePanel, Cydalio.Win.Controls.SmartPanel)
-        report = CType(Me.ActiveEditor, CVReportSheet)
+        smartPanel = CType(Me.CurrentPanel, Cydalio.Win.Controls.SmartPanel)
+        report = CType(Me.CurrentSheet, CVReportSheet)
 
         If smartPanel Is Nothing Then
             Return
@@ -93,8 +93,8 @@ Partial Public Class PowerPanels
         MenuCurrentMemberGraph.DropDownItems.Clear()
         MenuCurrentMemberGraph.Enabled = False
 
-        Me.MenuPastePanel.Enabled = HasContent(Me.CopiedPanel)
-        Me.MenuPastePanelMembers.Enabled = HasContent(Me.CopiedPanelMembers)
+        Me.MenuPastePanel.Enabled = Me.IsCopyPanelPresent()
+        Me.MenuPastePanelMembers.Enabled = Me.IsCopyPanelMembersPresent()
         Me.MenuCopyPanel.Enabled = smartPanel.Controls.Count > 0
         ' New Window is offered only when a copied panel with content exists.
         MenuNewWindow.Enabled = Me.MenuPastePanel.Enabled

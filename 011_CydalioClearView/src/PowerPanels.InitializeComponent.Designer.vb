@@ -2922,10 +2922,14 @@ Partial Class PowerPanels
         AddHandler Me.RBWindowRemoveGroup.Click, AddressOf Me.OnRBWindowRemoveGroup
         AddHandler Me.RBWindowRemovePanel.Click, AddressOf Me.OnRBWindowRemovePanel
         AddHandler Me.RSBNewWindow.Click, AddressOf Me.OnRSBNewWindow
+        AddHandler Me.RBNewWindowActiveReport.Click, AddressOf Me.OnRSBNewWindow
         AddHandler Me.RBNewWindowActivePanel.Click, AddressOf Me.OnRBNewWindowActivePanel
         AddHandler Me.RBNewWindowActiveSheet.Click, AddressOf Me.OnRBNewWindowActiveSheet
         AddHandler Me.RCBWindowAllowCascading.Click, AddressOf Me.OnRCBWindowAllowCascading
         AddHandler Me.RSBRefresh.Click, AddressOf Me.OnRSBRefresh
+        AddHandler Me.RBRefreshDocument.Click, AddressOf Me.OnRSBRefresh
+        AddHandler Me.RBRefreshSheet.Click, AddressOf Me.OnRSBRefresh
+        AddHandler Me.RBRefreshPanel.Click, AddressOf Me.OnRSBRefresh
         AddHandler Me.RBShowComments.Click, AddressOf Me.OnRBShowComments
         AddHandler Me.RBSolutions.Click, AddressOf Me.OnRBSolutionsExplorer
         AddHandler Me.RBReportingServices.Click, AddressOf Me.OnRBReportingServicesExplorer
@@ -3000,6 +3004,13 @@ Partial Class PowerPanels
         AddHandler Me.RBGraph3DTypeBar.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeScatter.Click, AddressOf Me.OnGraph3dType
         AddHandler Me.RBGraph3DTypeSurface.Click, AddressOf Me.OnGraph3dType
+        AddHandler Me.RNBGraph2DAlpha.ValueChanged, AddressOf Me.OnRNBFillStyle
+        AddHandler Me.RTBVisualEffectsGradientSimple.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
+        AddHandler Me.RTBVisualEffectsGradientTriangle.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
+        AddHandler Me.RTBVisualEffectsGradientSigmeBell.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
+        AddHandler Me.RTBVisualEffectsShapeRectangle.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
+        AddHandler Me.RTBVisualEffectsShapeEllipse.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
+        AddHandler Me.RTBVisualEffectsShapeEdge.Click, AddressOf Me.OnRTBVisualEffectsGradientShape
         ' Controls the pieces use beyond the designer file's list
         '
         'DocumentLabel
@@ -3035,9 +3046,214 @@ Partial Class PowerPanels
         Me.mnuSaveAsExcel.Name = "mnuSaveAsExcel"
         Me.mnuSaveAsExcel.Text = "Save as Excel without asking"
         Me.RBSaveAs.Items.Add(Me.mnuSaveAsExcel)
+        '
+        'MenuCopyPanel
+        '
+        Me.MenuCopyPanel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuCopyPanel.Name = "MenuCopyPanel"
+        Me.MenuCopyPanel.Text = "Copy Panel"
+        AddHandler Me.MenuCopyPanel.Click, AddressOf Me.OnRBCopyPanel
+        '
+        'MenuPastePanel
+        '
+        Me.MenuPastePanel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPastePanel.Name = "MenuPastePanel"
+        Me.MenuPastePanel.Text = "Paste Panel"
+        AddHandler Me.MenuPastePanel.Click, AddressOf Me.OnRBPastePanel
+        '
+        'MenuCopyPanelMembers
+        '
+        Me.MenuCopyPanelMembers = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuCopyPanelMembers.Name = "MenuCopyPanelMembers"
+        Me.MenuCopyPanelMembers.Text = "Copy Panel Members"
+        AddHandler Me.MenuCopyPanelMembers.Click, AddressOf Me.OnRBCopyPanelMembers
+        '
+        'MenuPastePanelMembers
+        '
+        Me.MenuPastePanelMembers = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPastePanelMembers.Name = "MenuPastePanelMembers"
+        Me.MenuPastePanelMembers.Text = "Paste Panel Members"
+        AddHandler Me.MenuPastePanelMembers.Click, AddressOf Me.OnRBPastePanelMembers
+        '
+        'MenuRenamePanel
+        '
+        Me.MenuRenamePanel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuRenamePanel.Name = "MenuRenamePanel"
+        Me.MenuRenamePanel.Text = "Rename Panel"
+        AddHandler Me.MenuRenamePanel.Click, AddressOf Me.OnRename
+        '
+        'MenuClosePanel
+        '
+        Me.MenuClosePanel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuClosePanel.Name = "MenuClosePanel"
+        Me.MenuClosePanel.Text = "Close Panel"
+        '
+        'MenuMaximizePanel
+        '
+        Me.MenuMaximizePanel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuMaximizePanel.Name = "MenuMaximizePanel"
+        Me.MenuMaximizePanel.Text = "Maximize Panel"
+        '
+        'MenuPanelLinks
+        '
+        Me.MenuPanelLinks = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPanelLinks.Name = "MenuPanelLinks"
+        Me.MenuPanelLinks.Text = "Panel Links"
+        '
+        'MenuPanelActions
+        '
+        Me.MenuPanelActions = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuPanelActions.Name = "MenuPanelActions"
+        Me.MenuPanelActions.Text = "Panel Actions"
+        '
+        'rnbShapeCornerRadius
+        '
+        Me.rnbShapeCornerRadius = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShapeCornerRadius.Name = "rnbShapeCornerRadius"
+        Me.rnbShapeCornerRadius.Text = "Shape Corner Radius"
+        Me.RGVisualEffectsShape.Items.Add(Me.rnbShapeCornerRadius)
+        AddHandler Me.rnbShapeCornerRadius.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShapeBorderWidth
+        '
+        Me.rnbShapeBorderWidth = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShapeBorderWidth.Name = "rnbShapeBorderWidth"
+        Me.rnbShapeBorderWidth.Text = "Shape Border Width"
+        Me.RGVisualEffectsShape.Items.Add(Me.rnbShapeBorderWidth)
+        AddHandler Me.rnbShapeBorderWidth.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShapeAngle
+        '
+        Me.rnbShapeAngle = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShapeAngle.Name = "rnbShapeAngle"
+        Me.rnbShapeAngle.Text = "Shape Angle"
+        Me.RGVisualEffectsShape.Items.Add(Me.rnbShapeAngle)
+        AddHandler Me.rnbShapeAngle.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbVisualEffectsOpacity
+        '
+        Me.rnbVisualEffectsOpacity = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbVisualEffectsOpacity.Name = "rnbVisualEffectsOpacity"
+        Me.rnbVisualEffectsOpacity.Text = "Visual Effects Opacity"
+        Me.RGVisualEffectsLight.Items.Add(Me.rnbVisualEffectsOpacity)
+        AddHandler Me.rnbVisualEffectsOpacity.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        Me.RGVisualEffectsLight.Items.Add(Me.rnbVisualEffectsBrightness)
+        AddHandler Me.rnbVisualEffectsBrightness.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbVisualEffectsContrast
+        '
+        Me.rnbVisualEffectsContrast = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbVisualEffectsContrast.Name = "rnbVisualEffectsContrast"
+        Me.rnbVisualEffectsContrast.Text = "Visual Effects Contrast"
+        Me.RGVisualEffectsLight.Items.Add(Me.rnbVisualEffectsContrast)
+        AddHandler Me.rnbVisualEffectsContrast.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbGradientIntensity
+        '
+        Me.rnbGradientIntensity = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbGradientIntensity.Name = "rnbGradientIntensity"
+        Me.rnbGradientIntensity.Text = "Gradient Intensity"
+        Me.RGVisualEffectsGradient.Items.Add(Me.rnbGradientIntensity)
+        AddHandler Me.rnbGradientIntensity.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbGradientAngle
+        '
+        Me.rnbGradientAngle = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbGradientAngle.Name = "rnbGradientAngle"
+        Me.rnbGradientAngle.Text = "Gradient Angle"
+        Me.RGVisualEffectsGradient.Items.Add(Me.rnbGradientAngle)
+        AddHandler Me.rnbGradientAngle.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShadowOffsetX
+        '
+        Me.rnbShadowOffsetX = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShadowOffsetX.Name = "rnbShadowOffsetX"
+        Me.rnbShadowOffsetX.Text = "Shadow Offset X"
+        Me.RGVisualEffectsShadow.Items.Add(Me.rnbShadowOffsetX)
+        AddHandler Me.rnbShadowOffsetX.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShadowOffsetY
+        '
+        Me.rnbShadowOffsetY = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShadowOffsetY.Name = "rnbShadowOffsetY"
+        Me.rnbShadowOffsetY.Text = "Shadow Offset Y"
+        Me.RGVisualEffectsShadow.Items.Add(Me.rnbShadowOffsetY)
+        AddHandler Me.rnbShadowOffsetY.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShadowBlur
+        '
+        Me.rnbShadowBlur = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShadowBlur.Name = "rnbShadowBlur"
+        Me.rnbShadowBlur.Text = "Shadow Blur"
+        Me.RGVisualEffectsShadow.Items.Add(Me.rnbShadowBlur)
+        AddHandler Me.rnbShadowBlur.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShadowTransparency
+        '
+        Me.rnbShadowTransparency = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShadowTransparency.Name = "rnbShadowTransparency"
+        Me.rnbShadowTransparency.Text = "Shadow Transparency"
+        Me.RGVisualEffectsShadow.Items.Add(Me.rnbShadowTransparency)
+        AddHandler Me.rnbShadowTransparency.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbShadowDepth
+        '
+        Me.rnbShadowDepth = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbShadowDepth.Name = "rnbShadowDepth"
+        Me.rnbShadowDepth.Text = "Shadow Depth"
+        Me.RGVisualEffectsShadow.Items.Add(Me.rnbShadowDepth)
+        AddHandler Me.rnbShadowDepth.ValueChanged, AddressOf Me.OnRNBVisualEffectsBrightnessValueChanged
+        '
+        'rnbRotationX
+        '
+        Me.rnbRotationX = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbRotationX.Name = "rnbRotationX"
+        Me.rnbRotationX.Text = "Rotation X"
+        Me.RGGraph3DProjections.Items.Add(Me.rnbRotationX)
+        AddHandler Me.rnbRotationX.ValueChanged, AddressOf Me.OnGraph3DEffects
+        '
+        'rnbRotationY
+        '
+        Me.rnbRotationY = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbRotationY.Name = "rnbRotationY"
+        Me.rnbRotationY.Text = "Rotation Y"
+        Me.RGGraph3DProjections.Items.Add(Me.rnbRotationY)
+        AddHandler Me.rnbRotationY.ValueChanged, AddressOf Me.OnGraph3DEffects
+        '
+        'rnbRotationZ
+        '
+        Me.rnbRotationZ = New C1.Win.C1Ribbon.RibbonNumericBox()
+        Me.rnbRotationZ.Name = "rnbRotationZ"
+        Me.rnbRotationZ.Text = "Rotation Z"
+        Me.RGGraph3DProjections.Items.Add(Me.rnbRotationZ)
+        AddHandler Me.rnbRotationZ.ValueChanged, AddressOf Me.OnGraph3DEffects
     End Sub
 
 #End Region
+    Friend WithEvents rnbShapeCornerRadius As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShapeBorderWidth As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShapeAngle As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbVisualEffectsOpacity As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbVisualEffectsContrast As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbGradientIntensity As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbGradientAngle As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShadowOffsetX As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShadowOffsetY As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShadowBlur As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShadowTransparency As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbShadowDepth As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbRotationX As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbRotationY As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents rnbRotationZ As C1.Win.C1Ribbon.RibbonNumericBox
+    Friend WithEvents MenuCopyPanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPastePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuCopyPanelMembers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPastePanelMembers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRenamePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuClosePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMaximizePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPanelLinks As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPanelActions As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DocumentLabel As C1.Win.C1Ribbon.RibbonLabel
     Friend WithEvents ServerCaptionLabel As C1.Win.C1Ribbon.RibbonLabel
     Friend WithEvents DatabaseCaptionLabel As C1.Win.C1Ribbon.RibbonLabel

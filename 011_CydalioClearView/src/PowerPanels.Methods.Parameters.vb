@@ -70,11 +70,11 @@ Partial Public Class PowerPanels
     ' Both menus and the toolbar list are cleared first so that repeated calls rebuild them
     ' instead of adding duplicate buttons.
     SmartPanelsStrip.Visible = True
-    PrimaryParameters.Items.Clear()
-    SecondaryParameters.Items.Clear()
+    RMParameterEdit.Items.Clear()
+    RMParameterRemove.Items.Clear()
     SmartPanels.ToolBars.Clear()
-    PrimaryParameters.Text = "Edit"
-    SecondaryParameters.Text = "Remove"
+    RMParameterEdit.Text = "Edit"
+    RMParameterRemove.Text = "Remove"
 
     If MyPivotTable.Parameters.Count > 0 Then
       For Each myParam In MyPivotTable.Parameters
@@ -87,9 +87,9 @@ Partial Public Class PowerPanels
         myEdit.Tag = myParam
         myRemove.Tag = myParam
 
-        PrimaryParameters.Items.Add(myEdit)
+        RMParameterEdit.Items.Add(myEdit)
 
-        SecondaryParameters.Items.Add(myRemove)
+        RMParameterRemove.Items.Add(myRemove)
 
         AddHandler myEdit.Click, AddressOf OnMenuParameterEdit
         AddHandler myRemove.Click, AddressOf OnMenuParameterRemove
@@ -112,8 +112,8 @@ Partial Public Class PowerPanels
     End If
 
     ' Empty Edit and Remove menus are hidden rather than shown blank.
-    PrimaryParameters.Visible = PrimaryParameters.Items.Count > 0
-    SecondaryParameters.Visible = SecondaryParameters.Items.Count > 0
+    RMParameterEdit.Visible = RMParameterEdit.Items.Count > 0
+    RMParameterRemove.Visible = RMParameterRemove.Items.Count > 0
     ParameterManager.Visible = SmartPanelsStrip.Visible
   End Sub
 

@@ -34,13 +34,13 @@ Partial Public Class PowerPanels
         Dim MyRemoveButton As C1.Win.C1Ribbon.RibbonButton
 
         ' Exits before anything is cleared, so a hidden group keeps its previous items and state.
-        If (Not RGConditional.Visible) Then Exit Sub
+        If (Not RGConditionalSelectedMeasure.Visible) Then Exit Sub
 
         InitialiseFormatMenus()
 
         ' Reset everything before the null checks, so a missing table, query or measure list
         ' leaves an empty menu showing "(none)".
-        RMConditionalFormats.Items.Clear()
+        RSBConditionalMeasure.Items.Clear()
         RBFormatEdit.Visible = False
         RBFormatRemove.Visible = False
 
@@ -57,8 +57,8 @@ Partial Public Class PowerPanels
         RBFormatClear.Visible = False
         RBFormatApply.Visible = False
 
-        RMConditionalFormats.Text = "(none)"
-        RMConditionalFormats.Tag = Nothing
+        RSBConditionalMeasure.Text = "(none)"
+        RSBConditionalMeasure.Tag = Nothing
 
         If (MyPivotTable Is Nothing) Then Exit Sub
 
@@ -82,14 +82,14 @@ Partial Public Class PowerPanels
                 ' Long captions are cut to 20 characters plus "...": a 25-character caption shows
                 ' its first 20. The submenu keeps the full caption.
                 If (Len(MyCaption) > 20) Then
-                    RMConditionalFormats.Text = MyCaption.Substring(0, Math.Min(20, Len(MyCaption))) & "..."
+                    RSBConditionalMeasure.Text = MyCaption.Substring(0, Math.Min(20, Len(MyCaption))) & "..."
                 Else
-                    RMConditionalFormats.Text = TempMeasure.Caption
+                    RSBConditionalMeasure.Text = TempMeasure.Caption
                 End If
 
                 ' The heading label is added only once, before the first submenu.
-                If (RMConditionalFormats.Items.Count = 0) Then
-                    RMConditionalFormats.Items.Add(New C1.Win.C1Ribbon.RibbonLabel("Remove/Edit"))
+                If (RSBConditionalMeasure.Items.Count = 0) Then
+                    RSBConditionalMeasure.Items.Add(New C1.Win.C1Ribbon.RibbonLabel("Remove/Edit"))
                 End If
 
                 MyMenu = New C1.Win.C1Ribbon.RibbonMenu()
@@ -108,7 +108,7 @@ Partial Public Class PowerPanels
                 AddHandler MyRemoveButton.Click, AddressOf OnRemoveException
                 MyMenu.Items.Add(MyRemoveButton)
 
-                RMConditionalFormats.Items.Add(MyMenu)
+                RSBConditionalMeasure.Items.Add(MyMenu)
 
                 If (MyMeasure Is Nothing) Then MyMeasure = TempMeasure
             End If
