@@ -131,12 +131,12 @@ Namespace Win.OLAP
           Dim HasGraphs As Boolean = False
           ' Open charts are redrawn after each display, and both chart kinds are closed when none
           ' remain.
-          HasGraphs = Me.Graphs.Count > 0 OrElse Me.Graphs3D.Count > 0
+          HasGraphs = Me.PivotGraphs.Count > 0 OrElse Me.PivotGraphs3D.Count > 0
           If HasGraphs Then
-            If Me.Graphs.Count > 0 Then
+            If Me.PivotGraphs.Count > 0 Then
               Me.ExecuteOperation(PivotTableOperations.DisplayGraph, Nothing)
             End If
-            If Me.Graphs3D.Count > 0 Then
+            If Me.PivotGraphs3D.Count > 0 Then
               Me.ExecuteOperation(PivotTableOperations.DisplayGraph3D, Nothing)
             End If
           Else
@@ -146,36 +146,36 @@ Namespace Win.OLAP
 
         Case PivotTableEvents.ExecutionCompleted
           'first item of the history
-          If Me.QueryHistory.Count = 0 AndAlso Me.Query IsNot Nothing Then
+          If Me.PivotHistories.Count = 0 AndAlso Me.Query IsNot Nothing Then
             Dim HistorySelected As New PivotHistory
             HistorySelected.Query = Me.Query.Clone(False)
             HistorySelected.DataSource = mvarDataSource
-            Me.QueryHistory.Add(HistorySelected)
+            Me.PivotHistories.Add(HistorySelected)
             ' The index is set to the new count, so it is the one-based position of the newest
             ' entry. After the first entry it is 1.
-            mvarCurrentHistoryIndex = Me.QueryHistory.Count
+            mvarCurrentHistoryIndex = Me.PivotHistories.Count
           End If
 
         Case PivotTableEvents.LayoutChanged
           ' A layout change is recorded only after the first entry exists and only while history
           ' is on.
-          If Me.QueryHistory.Count > 0 AndAlso Me.HistoryOn AndAlso Me.Query IsNot Nothing Then
+          If Me.PivotHistories.Count > 0 AndAlso Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
             Me.TrimHistory()
             Dim HistorySelected As New PivotHistory
             HistorySelected.Query = Me.Query.Clone(False)
             HistorySelected.DataSource = mvarDataSource
-            Me.QueryHistory.Add(HistorySelected)
-            mvarCurrentHistoryIndex = Me.QueryHistory.Count
+            Me.PivotHistories.Add(HistorySelected)
+            mvarCurrentHistoryIndex = Me.PivotHistories.Count
           End If
 
         Case PivotTableEvents.ResumeHistory
-          If Me.HistoryOn AndAlso Me.Query IsNot Nothing Then
+          If Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
             Me.TrimHistory()
             Dim HistorySelected As New PivotHistory
             HistorySelected.Query = Me.Query.Clone(False)
             HistorySelected.DataSource = mvarDataSource
-            Me.QueryHistory.Add(HistorySelected)
-            mvarCurrentHistoryIndex = Me.QueryHistory.Count
+            Me.PivotHistories.Add(HistorySelected)
+            mvarCurrentHistoryIndex = Me.PivotHistories.Count
           End If
           ' History is switched back on even when no entry was added above.
           mvarHistoryOn = True

@@ -150,7 +150,7 @@ Namespace Win.OLAP
                     ' Parameters whose Parse returns False are discarded; valid ones are appended
                     ' to the existing Parameters.
                     If Parameter.Parse(ParameterNode) Then
-                        Me.Parameters.Add(Parameter)
+                        Me.PivotParameters.Add(Parameter)
                     End If
                 End If
             Next
@@ -171,9 +171,9 @@ Namespace Win.OLAP
                 If oNote.Name = GetType(PivotCellNote).Name AndAlso oNote.ChildNodes IsNot Nothing AndAlso oNote.ChildNodes.Count > 0 Then
                     CellNote = New PivotCellNote
                     ' Notes whose Parse returns False are discarded; valid ones are appended to
-                    ' the existing CellNotes.
+                    ' the existing PivotCellNotes.
                     If CellNote.Parse(oNote) Then
-                        Me.CellNotes.Add(CellNote)
+                        Me.PivotCellNotes.Add(CellNote)
                     End If
                 End If
             Next
