@@ -159,13 +159,13 @@ Partial Public Class PowerPanels
                 ' refreshed instead of loading cube items.
                 If Me.CubeObjectsExplorer.ItemsRequireInitialisation Then
                     Me.CubeObjectsExplorer.ItemsRequireInitialisation = False
-                    Me.RefreshExplorers(Me.ExplorerDockPanel)
+                    Me.RefreshExplorers(Me.DockingTabRight)
                 End If
             End If
         Else
             If Me.CubeObjectsExplorer.ItemsRequireInitialisation Then
                 Me.CubeObjectsExplorer.ItemsRequireInitialisation = False
-                Me.RefreshExplorers(Me.ExplorerDockPanel)
+                Me.RefreshExplorers(Me.DockingTabRight)
             End If
         End If
 

@@ -9,14 +9,14 @@ Partial Public Class PowerPanels
 	Implements Cydalio.Win.OLAP.ISQLTableEvents
 
 	Private Sub OnMenuCopy(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-		' The menu's sender and args are not passed on. CopyDockControl always receives Nothing
+		' The menu's sender and args are not passed on. OnRBCopyPanel always receives Nothing
 		' and EventArgs.Empty.
-		CopyDockControl(Nothing, System.EventArgs.Empty)
+		OnRBCopyPanel(Nothing, System.EventArgs.Empty)
 	End Sub
 
 	Private Sub OnMenuPaste(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 		' As with copy, the paste handler always receives Nothing and EventArgs.Empty.
-		PasteDockControl(Nothing, System.EventArgs.Empty)
+		OnRBPastePanel(Nothing, System.EventArgs.Empty)
 	End Sub
 
 	Private Sub OnMenuEdit(ByVal MySender As System.Object, ByVal e As System.EventArgs)
@@ -94,35 +94,35 @@ Partial Public Class PowerPanels
 				If (MyRepSheet Is Nothing) Then
 					Exit Sub
 				End If
-				MyPivot = DockControlPivotData()
+				MyPivot = GetPivotData()
 				MyRepSheet.AddPivotData(MyPivot)
 			Case MySender Is MenuInsertSegmentation
 				MySegmentationSheet = Me.CurrentSheet
 				If (MySegmentationSheet Is Nothing) Then
 					Exit Sub
 				End If
-				MySAData = DockControlSegmentation()
+				MySAData = GetSegmentationData()
 				MySegmentationSheet.AddSegmentation(MySAData)
 			Case MySender Is MenuInsertRankTrend
 				MyRankSheet = Me.CurrentSheet
 				If (MyRankSheet Is Nothing) Then
 					Exit Sub
 				End If
-				MyRankSA = DockControlRankSA()
+				MyRankSA = GetRankTrendData()
 				MyRankSheet.AddGraphData(MyRankSA)
 			Case MySender Is MenuInsertSqlQuery
 				MySQLSheet = Me.CurrentSheet
 				If (MySQLSheet Is Nothing) Then
 					Exit Sub
 				End If
-				MySQLData = DockControlSQLData()
+				MySQLData = GetSQLData()
 				MySQLSheet.AddSQLData(MySQLData)
 			Case MySender Is MenuInsertDAXQuery
 				MyDAXSheet = Me.CurrentSheet
 				If (MyDAXSheet Is Nothing) Then
 					Exit Sub
 				End If
-				MyDAXData = DockControlDAXData()
+				MyDAXData = GetDAXData()
 				MyDAXSheet.AddDAXData(MyDAXData)
 			Case MySender Is MenuInsertWebUrl
 				MyWebSheet = Me.CurrentSheet
@@ -130,7 +130,7 @@ Partial Public Class PowerPanels
 					Exit Sub
 				End If
 				MyWebURL = String.Empty
-				MyEditorWebURL = New DialogWebPageURL(Localization)
+				MyEditorWebURL = New DialogWebPageURL(Me.ColorSchema)
 				Try
 					MyEditorWebURL.ShowDialog(Me)
 					' The result is read before the Finally block disposes the dialog.
@@ -157,7 +157,7 @@ Partial Public Class PowerPanels
 				End If
 				MyReportURL = String.Empty
 				MyImageURL = String.Empty
-				MyEditorImageURL = New DialogReportPageURL(Localization)
+				MyEditorImageURL = New DialogReportPageURL(Me.ColorSchema)
 				Try
 					MyEditorImageURL.ShowDialog(Me)
 					If MyEditorImageURL.IsOK Then
@@ -198,7 +198,7 @@ Partial Public Class PowerPanels
 				If MyScrollSheet Is Nothing Then
 					Exit Sub
 				End If
-				MyScrollPanel = GetDockControl()
+				MyScrollPanel = Me.CurrentPanel
 				If MyScrollPanel Is Nothing Then
 					Exit Sub
 				End If
@@ -232,7 +232,7 @@ Partial Public Class PowerPanels
 				If MyDesignSheet Is Nothing Then
 					Exit Sub
 				End If
-				MyDesignPanel = GetDockControl()
+				MyDesignPanel = Me.CurrentPanel
 				If MyDesignPanel Is Nothing Then
 					Exit Sub
 				End If
@@ -255,7 +255,7 @@ Partial Public Class PowerPanels
 		Dim MyPivots As Cydalio.Win.OLAP.Source.CVMultiReport
 
 		' Both lookups run before either result is checked.
-		MyPanel = GetDockControl()
+		MyPanel = Me.CurrentPanel
 		MyReportSheet = Me.CurrentSheet
 		If MyPanel Is Nothing Then
 			Exit Sub

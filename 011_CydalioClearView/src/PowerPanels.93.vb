@@ -83,7 +83,7 @@ Partial Public Class PowerPanels
     Public ReadOnly Property SegmentationControl() As Cydalio.BIAnalysis.Segmentation.SegmentationControl Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.SegmentationControl
         Get
 
-            Dim MyCVReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet = CVReportSheet
+            Dim MyCVReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet = Me.CurrentSheet
             Dim FNothing As Boolean = MyCVReportSheet Is Nothing
 
             ' With no report sheet open, there is no segmentation control.

@@ -131,7 +131,7 @@ Namespace Global.Cydalio.ClearView
                             ' The ribbon is refreshed only while IsDocumentChanged is False. On an
                             ' executed sheet the third pass repeats this check for QueryError.
                             If Not IsDocumentChanged Then
-                                UpdateRibbon()
+                                InitialiseRibbon()
                             End If
                         End If
                     End If
@@ -175,7 +175,7 @@ Namespace Global.Cydalio.ClearView
                     ' The document is looked up by the sending panel's ID, while the target panel
                     ' comes from the query's PanelID. The graph can therefore only be placed in a
                     ' panel of the same document.
-                    MyGraphDocument = CType(GetDocument(PanelID), IBaseDocument)
+                    MyGraphDocument = CType(GetDocumentByPanelID(PanelID), IBaseDocument)
 
                     If MyGraphDocument Is Nothing Then
                         Exit Sub
@@ -290,7 +290,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Sub
                     End If
 
-                    MyGraph3DDocument = CType(GetDocument(PanelID), IBaseDocument)
+                    MyGraph3DDocument = CType(GetDocumentByPanelID(PanelID), IBaseDocument)
 
                     If MyGraph3DDocument Is Nothing Then
                         Exit Sub
@@ -346,7 +346,7 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                 Case PivotTableEvents.ExtendApps
-                    MyBaseDocument = CType(GetDocument(PanelID), IBaseDocument)
+                    MyBaseDocument = CType(GetDocumentByPanelID(PanelID), IBaseDocument)
 
                     If MyBaseDocument Is Nothing Then
                         Exit Sub
@@ -355,7 +355,7 @@ Namespace Global.Cydalio.ClearView
                     ' Spreading a member to linked panels happens only for cascading documents.
                     ' Other documents ignore ExtendApps.
                     If MyBaseDocument.IsCascading Then
-                        MyReportSheet = CType(GetReportSheet(PanelID), CVReportSheet)
+                        MyReportSheet = CType(GetSheetByPanelID(PanelID), CVReportSheet)
 
                         If MyReportSheet Is Nothing Then
                             Exit Sub
@@ -457,7 +457,7 @@ Namespace Global.Cydalio.ClearView
 
             ' The remaining events need a report sheet in the Executed state. Before that, note
             ' editing, cell selection, exploring and the status updates below are ignored.
-            MyDocument = CType(GetReportSheet(PanelID), CVReportSheet)
+            MyDocument = CType(GetSheetByPanelID(PanelID), CVReportSheet)
 
             If MyDocument Is Nothing Then
                 Exit Sub
@@ -526,7 +526,7 @@ Namespace Global.Cydalio.ClearView
                     SetPanelProgress(My.Resources.Ready, False)
 
                     If Not IsDocumentChanged Then
-                        UpdateRibbon()
+                        InitialiseRibbon()
                     End If
 
                     ' Cell actions are only switched on here. EndCalculation is the place that
@@ -540,7 +540,7 @@ Namespace Global.Cydalio.ClearView
 
                 Case PivotTableEvents.ExecutionError
                     If Not IsDocumentChanged Then
-                        UpdateRibbon()
+                        InitialiseRibbon()
                     End If
 
                 Case PivotTableEvents.ExecutionCancelled
@@ -657,6 +657,33 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.EndUpdate
                     SetPanelProgress(My.Resources.Ready, False)
             End Select
+        End Sub
+
+        ''' <summary>
+        ''' Redraws the explorers of a dock (the right docking tab when none is named), so they
+        ''' show the pivot table's new layout.
+        ''' </summary>
+        Friend Sub RefreshExplorers(Optional ByVal MyDock As Control = Nothing)
+            If MyDock Is Nothing Then MyDock = Me.DockingTabRight
+            For Each MyExplorer As Control In MyDock.Controls
+                MyExplorer.Refresh()
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The panel's actions menu follows whether a cell is selected.
+        ''' </summary>
+        Private Sub SetCellActionsEnabled(ByVal MyEnabled As Boolean)
+            Me.MenuPanelActions.Enabled = MyEnabled
+        End Sub
+
+        ''' <summary>
+        ''' Opens the cube objects explorer on the current pivot table for the measure asked for.
+        ''' </summary>
+        Private Sub ExploreMeasure(ByVal MyMeasure As PivotMeasure)
+            If MyMeasure Is Nothing OrElse Me.PivotTable Is Nothing Then Exit Sub
+            Me.CubeObjectsExplorer.IntializeDataExplorer(Me.PivotTable, False)
+            Me.ShowExplorer(Me.CubeObjectsExplorer)
         End Sub
     End Class
 End Namespace
