@@ -184,8 +184,8 @@ Partial Public Class PowerPanels
 
                     DockingTabFill.Font = New Font("Trebuchet MS", 12.0F, FontStyle.Bold, GraphicsUnit.Point, CType(238, Byte))
 
-                    If dckDocuments.TabPages.Count > 0 Then
-                        For Each tabPage As C1.Win.C1Command.C1DockingTabPage In dckDocuments.TabPages
+                    If DockingTabFill.TabPages.Count > 0 Then
+                        For Each tabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                             ' Only tab pages whose type implements IColorSchema get the new value.
                             ' The lookup is by the interface's full name.
                             Dim tabInterface As Type = tabPage.GetType.GetInterface(GetType(Cydalio.Common.IColorSchema).FullName)
@@ -200,9 +200,9 @@ Partial Public Class PowerPanels
                     If Me.FilterExplorer IsNot Nothing Then Me.FilterExplorer.RefreshColors()
                     If Me.ConditionalExplorer IsNot Nothing Then Me.ConditionalExplorer.RefreshColors()
 
-                    If m_PivotGraph IsNot Nothing Then
-                        m_PivotGraph.ChartStyle = Cydalio.Win.Charts.ChartStyleDictionnary.GetChartStyle(MyValue)
-                        m_PivotGraph.Refresh()
+                    If Me.PivotGraph IsNot Nothing Then
+                        Me.PivotGraph.ChartStyle = Cydalio.Win.Charts.ChartStyleDictionnary.GetChartStyle(MyValue)
+                        Me.PivotGraph.Refresh()
                     End If
 
                     If Me.SegmentationExplorer IsNot Nothing Then Me.SegmentationExplorer.RefreshColors()
@@ -211,11 +211,11 @@ Partial Public Class PowerPanels
                     ' Office2007Blue and the second gets Custom.
                     If Me.DistributionExplorer IsNot Nothing Then Me.DistributionExplorer.ColorSchema = Me.ColorSchema
                     If m_StatusPanel IsNot Nothing Then m_StatusPanel.ColorSchema = Me.ColorSchema
-                    If m_StartPage IsNot Nothing Then m_StartPage.ColorSchema = MyValue
+                    If DCStartPage IsNot Nothing Then DCStartPage.ColorSchema = MyValue
                     If m_KPIBrowser IsNot Nothing Then m_KPIBrowser.ColorSchema = Me.ColorSchema
                     If m_FunctionsExplorer IsNot Nothing Then m_FunctionsExplorer.RefreshColors()
-                    If m_ReportingServicesExplorer IsNot Nothing Then m_ReportingServicesExplorer.ColorSchema = MyValue
-                    If m_SolutionExplorer IsNot Nothing Then m_SolutionExplorer.ColorSchema = MyValue
+                    If ReportServersSource IsNot Nothing Then ReportServersSource.ColorSchema = MyValue
+                    If SolutionsSource IsNot Nothing Then SolutionsSource.ColorSchema = MyValue
                     If m_DataSourceExplorer IsNot Nothing Then m_DataSourceExplorer.ColorSchema = MyValue
 
                     ' ToolStripManager.Renderer is process-wide and affects every ToolStrip that

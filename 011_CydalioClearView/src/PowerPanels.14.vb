@@ -69,7 +69,7 @@ Partial Public Class PowerPanels
 
         Try
 
-            Call MyDialogSelectPivotMeasure.Initialize(Me.ImageList, MyPivotMeasures)
+            Call MyDialogSelectPivotMeasure.Initialize(Me.ImageList16, MyPivotMeasures)
 
             MyDialogSelectPivotMeasure.ShowDialog(Me)
 
@@ -209,7 +209,7 @@ Partial Public Class PowerPanels
         Dim MyPivotTable As PivotTable
         Dim MyDescriptionNull As Boolean
 
-        MyDistributionAnalysis = DirectCast(Me.Distribution, IDistributionAnalysis)
+        MyDistributionAnalysis = DirectCast(Me.DistributionAnalysis, IDistributionAnalysis)
         MyDescriptionNull = MyDistributionAnalysis.Description Is Nothing
 
         If MyDescriptionNull = True Then Exit Sub

@@ -170,7 +170,7 @@ Partial Public Class PowerPanels
                 ' The document is found through the sender's container name. The target panel is
                 ' then taken from that document by PanelID, so it need not be the sender's own
                 ' panel.
-                Dim myDocument As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.GetDocument(mySource), Cydalio.Win.OLAP.Source.IBaseDocument)
+                Dim myDocument As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.GetDocumentByPanelID(mySource), Cydalio.Win.OLAP.Source.IBaseDocument)
                 If myDocument Is Nothing Then Return
                 Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(myDocument.Items(myQuery.PanelID), Cydalio.Win.Controls.SmartPanel)
                 If mySmartPanel Is Nothing Then Return
@@ -194,7 +194,7 @@ Partial Public Class PowerPanels
                 Dim myItemQuery As Cydalio.Solutions.PivotGraphQuery = CType(MyData, Cydalio.Solutions.PivotGraphQuery)
                 If String.IsNullOrEmpty(myItemQuery.UniqueName) Then Return
                 If String.IsNullOrEmpty(myItemQuery.PanelID) Then Return
-                Dim myDocument As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.GetDocument(mySource), Cydalio.Win.OLAP.Source.IBaseDocument)
+                Dim myDocument As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.GetDocumentByPanelID(mySource), Cydalio.Win.OLAP.Source.IBaseDocument)
                 If myDocument Is Nothing Then Return
                 Dim myPanel As Cydalio.Win.Controls.SmartPanel = CType(myDocument.Items(myItemQuery.PanelID), Cydalio.Win.Controls.SmartPanel)
                 If myPanel Is Nothing Then Return

@@ -165,7 +165,7 @@ Partial Public Class PowerPanels
         Dim mvarDocumentName As String, mvarMyDocument As IBaseDocument
         Dim mvarMyReport As Global.PowerPanels.Repositories.Report, mvarReportGroup As Global.PowerPanels.Repositories.ReportGroup
         Dim mvarRepositoryConnection As FormRepositoryReport, mvarCount As Boolean
-        mvarMyDocument = CType(Me.PanelsDocument, IBaseDocument)
+        mvarMyDocument = CType(Me.CurrentDocument, IBaseDocument)
         mvarCount = Not mvarMyDocument Is Nothing
         If Not mvarCount Then Exit Sub
         mvarDocumentName = mvarMyDocument.DocumentName
@@ -176,7 +176,7 @@ Partial Public Class PowerPanels
         mvarReportGroup = Nothing
 
         'Connecting to the general repository
-        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList, Me.DefaultIcons)
+        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList16, Me.DefaultIcons)
         ' The dialog is disposed in Finally, even if ShowDialog throws.
         Try
             'Selecting the report group
@@ -199,7 +199,7 @@ Partial Public Class PowerPanels
         ' returned both a report and a group.
         mvarCount = Not mvarMyReport Is Nothing AndAlso Not mvarReportGroup Is Nothing
         If Not mvarCount Then Exit Sub
-        Call Me.RepositoryExplorer.AddReport(mvarReportGroup, mvarMyReport)
+        Call Me.RepositoriesSource.AddReport(mvarReportGroup, mvarMyReport)
     End Sub
 
 #End Region

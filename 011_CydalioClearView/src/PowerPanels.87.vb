@@ -102,8 +102,8 @@ Partial Public Class PowerPanels
                 End If
             End If
 
-            C1DockingTabsMultiReportCV.TabPages.Add(mySP)
-            C1DockingTabsMultiReportCV.SelectedTab = mySP
+            DockingTabFill.TabPages.Add(mySP)
+            DockingTabFill.SelectedTab = mySP
 
             IsDocumentChanged = False
             mySP.SetDocumentChanged()
@@ -195,7 +195,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     Public ReadOnly Property SQLTable As Cydalio.Win.OLAP.SQLTable Implements Cydalio.Win.OLAP.ISQLTableEvents.SQLTable
         Get
-            Dim r As CVReportSheet = CType(SelectedSheet, CVReportSheet)
+            Dim r As CVReportSheet = CType(Me.CurrentSheet, CVReportSheet)
             If r Is Nothing Then
                 Return Nothing
             End If

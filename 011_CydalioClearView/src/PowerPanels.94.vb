@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
                 If String.IsNullOrEmpty(myPivotGraph.UniqueName) Then Return
                 If String.IsNullOrEmpty(myPivotGraph.PanelID) Then Return
                 '>Get the document.
-                myDoc = DirectCast(GetParentDocument(PanelID), IBaseDocument)
+                myDoc = DirectCast(GetDocumentByPanelID(PanelID), IBaseDocument)
                 '> return if document is nothing
                 If myDoc Is Nothing Then Return
                 ' The document is found through the sender's panel, but the graph goes to the

@@ -171,7 +171,7 @@ Partial Public Class PowerPanels
                     ' The root element must be named after the type, SolutionPivotStyle.
                     xmlnode = xmlfile.SelectSingleNode(GetType(Cydalio.Solutions.SolutionPivotStyle).Name)
 
-                    MyPivotStyle = New Cydalio.Solutions.SolutionPivotStyle(Me.Client, xmlnode)
+                    MyPivotStyle = New Cydalio.Solutions.SolutionPivotStyle(Me.SolutionClient, xmlnode)
 
                     ' A style that fails IsValid is dropped, so callers get either a valid style
                     ' or Nothing.
@@ -190,7 +190,7 @@ Partial Public Class PowerPanels
     Public ReadOnly Property PivotTable() As Cydalio.Win.OLAP.PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
 
         Get
-            Dim MyView As Cydalio.Win.OLAP.Source.CVReportSheet = Me.ReportSheet
+            Dim MyView As Cydalio.Win.OLAP.Source.CVReportSheet = Me.CurrentSheet
 
             ' Returns Nothing when no report sheet is open or the report sheet holds no sheet.
             If MyView Is Nothing Then Return Nothing
