@@ -27,12 +27,12 @@ Namespace Win.OLAP
             ' SetTypeAndStacking is swallowed and the style sections below still run.
             Try
                 '#Graph 2d Type
-                mvarGraph2dType = CType(Me.PivotGraphSetting.Chart.ChartGroup.Graph2dType, Graph2dType)
+                mvarGraph2dType = CType(Me.PivotGraphSetting.PivotGraphChart.ChartGroup.Graph2dType, Graph2dType)
                 SetTypeAndStacking(Me.ChartGroups.Group0, mvarGraph2dType)
                 ' Group1 gets a type only when IsStackChart is True. Otherwise its type is left as
                 ' it was.
                 If IsStackChart = True Then
-                    mvarGraph2dType2 = CType(Me.PivotGraphSetting.Chart.ChartGroup2.Graph2dType, Graph2dType)
+                    mvarGraph2dType2 = CType(Me.PivotGraphSetting.PivotGraphChart.ChartGroup2.Graph2dType, Graph2dType)
                     SetTypeAndStacking(Me.ChartGroups.Group1, mvarGraph2dType2)
                 End If
 
@@ -54,11 +54,11 @@ Namespace Win.OLAP
                 If Me.ChartGroups.Group0 Is Nothing Then Exit Sub
 
                 '#Chart Style
-                If Me.PivotGraphSetting.Chart IsNot Nothing AndAlso Me.PivotGraphSetting.Chart.Style IsNot Nothing Then
+                If Me.PivotGraphSetting.PivotGraphChart IsNot Nothing AndAlso Me.PivotGraphSetting.PivotGraphChart.PivotGraphStyle IsNot Nothing Then
                     ' Both chart group blocks below sit inside this If. When Chart.Style is
                     ' Nothing, neither group gets its bar, high-low or pie values, even if
                     ' ChartGroup or ChartGroup2 is stored.
-                    Dim chartStyle As PivotGraphStyle = Me.PivotGraphSetting.Chart.Style
+                    Dim chartStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChart.PivotGraphStyle
                     Me.Style.BackColor = chartStyle.BackColor
                     Me.Style.BackColor2 = chartStyle.BackColor2
                     Me.Style.Font = chartStyle.Font
@@ -86,7 +86,7 @@ Namespace Win.OLAP
                     If Not (chartStyle.Rotation < 0 OrElse chartStyle.Rotation > 3) Then Me.Style.Rotation = CType(chartStyle.Rotation, RotationEnum)
 
                     '#ChartGroup 0
-                    Dim chartGroup As PivotGraphChartGroup = Me.PivotGraphSetting.Chart.ChartGroup
+                    Dim chartGroup As PivotGraphChartGroup = Me.PivotGraphSetting.PivotGraphChart.ChartGroup
                     ' These Group0 values are written first. The PlotArea Bar and Pie sections
                     ' further down write ClusterWidth, ClusterOverlap, OtherOffset, Start and
                     ' InnerRadius of Group0 again and win when they are present, so the two
@@ -103,7 +103,7 @@ Namespace Win.OLAP
                     End If
 
                     '#ChartGroup 1
-                    chartGroup = Me.PivotGraphSetting.Chart.ChartGroup2
+                    chartGroup = Me.PivotGraphSetting.PivotGraphChart.ChartGroup2
                     ' Group1's bar, high-low and pie values are copied whenever ChartGroup2 is
                     ' stored, without the IsStackChart check that guards its type at the top.
                     If chartGroup IsNot Nothing Then
@@ -119,10 +119,10 @@ Namespace Win.OLAP
                 End If
 
                 '#Pivot Graph ChartArea
-                If Me.PivotGraphSetting.ChartArea IsNot Nothing Then
+                If Me.PivotGraphSetting.PivotGraphChartArea IsNot Nothing Then
                     '#ChartArea Style
-                    If Me.PivotGraphSetting.ChartArea.Style IsNot Nothing Then
-                        Dim areaStyle As PivotGraphStyle = Me.PivotGraphSetting.ChartArea.Style
+                    If Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle IsNot Nothing Then
+                        Dim areaStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle
                         Me.ChartArea.Style.BackColor = areaStyle.BackColor
                         Me.ChartArea.Style.BackColor2 = areaStyle.BackColor2
                         Me.ChartArea.Style.Font = areaStyle.Font
@@ -144,8 +144,8 @@ Namespace Win.OLAP
                     End If
 
                     '#X Axis
-                    If Me.PivotGraphSetting.ChartArea.AxisX IsNot Nothing Then
-                        Dim axisX As PivotGraphChartAreaAxis = Me.PivotGraphSetting.ChartArea.AxisX
+                    If Me.PivotGraphSetting.PivotGraphChartArea.AxisX IsNot Nothing Then
+                        Dim axisX As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisX
                         Me.ChartArea.AxisX.AnnotationRotation = 0
                         ' Outside -45..45, the X annotations stay at 0 degrees. The Y and Y2 axes
                         ' accept the wider range -140..140.
@@ -173,8 +173,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Y Axis
-                    If Me.PivotGraphSetting.ChartArea.AxisY IsNot Nothing Then
-                        Dim axisY As PivotGraphChartAreaAxis = Me.PivotGraphSetting.ChartArea.AxisY
+                    If Me.PivotGraphSetting.PivotGraphChartArea.AxisY IsNot Nothing Then
+                        Dim axisY As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisY
                         Me.ChartArea.AxisY.AnnotationRotation = 0
                         If Not (axisY.AnnotationRotation < -140 OrElse axisY.AnnotationRotation > 140) Then Me.ChartArea.AxisY.AnnotationRotation = axisY.AnnotationRotation
                         Me.ChartArea.AxisY.Compass = CompassEnum.West
@@ -204,8 +204,8 @@ Namespace Win.OLAP
                         Try
                             ' Y2 is set only for stack charts. Otherwise its stored values are
                             ' ignored.
-                            If Me.PivotGraphSetting.ChartArea.AxisY2 IsNot Nothing Then
-                                chartAreaAxis = Me.PivotGraphSetting.ChartArea.AxisY2
+                            If Me.PivotGraphSetting.PivotGraphChartArea.AxisY2 IsNot Nothing Then
+                                chartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisY2
                                 Me.ChartArea.AxisY2.AnnotationRotation = 0
                                 If Not (chartAreaAxis.AnnotationRotation < -140 OrElse chartAreaAxis.AnnotationRotation > 140) Then Me.ChartArea.AxisY2.AnnotationRotation = chartAreaAxis.AnnotationRotation
                                 Me.ChartArea.AxisY2.Compass = CompassEnum.East
@@ -227,9 +227,9 @@ Namespace Win.OLAP
                 End If
 
                 '#Plot Area
-                If Me.PivotGraphSetting.PlotArea IsNot Nothing Then
-                    If Me.PivotGraphSetting.PlotArea.Style IsNot Nothing Then
-                        Dim plotStyle As PivotGraphStyle = Me.PivotGraphSetting.PlotArea.Style
+                If Me.PivotGraphSetting.PivotGraphPlotArea IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle IsNot Nothing Then
+                        Dim plotStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle
                         ' The plot area takes only colours, gradient and hatch. Its style's font,
                         ' border, alignment and rotation are not read.
                         Me.ChartArea.PlotArea.BackColor = plotStyle.BackColor
@@ -242,8 +242,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Bar
-                    If Me.PivotGraphSetting.PlotArea.Bar IsNot Nothing Then
-                        Dim plotBar As PivotGraphPlotAreaBar = Me.PivotGraphSetting.PlotArea.Bar
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.Bar IsNot Nothing Then
+                        Dim plotBar As PivotGraphPlotAreaBar = Me.PivotGraphSetting.PivotGraphPlotArea.Bar
                         Me.ChartGroups.Group0.Bar.Appearance = BarAppearanceEnum.Normal
                         If Not (plotBar.Appearance < 0 OrElse plotBar.Appearance > 3) Then Me.ChartGroups.Group0.Bar.Appearance = CType(plotBar.Appearance, BarAppearanceEnum)
                         Me.ChartGroups.Group0.Bar.ClusterWidth = 0
@@ -257,8 +257,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Pie
-                    If Me.PivotGraphSetting.PlotArea.Pie IsNot Nothing Then
-                        Dim plotPie As PivotGraphPlotAreaPie = Me.PivotGraphSetting.PlotArea.Pie
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.Pie IsNot Nothing Then
+                        Dim plotPie As PivotGraphPlotAreaPie = Me.PivotGraphSetting.PivotGraphPlotArea.Pie
                         ' The three pie values are reset to 0 before the checks. An out-of-range
                         ' stored value therefore yields 0 and replaces the ChartGroup value
                         ' written above. InnerRadius accepts only 0..66; OtherOffset and Start
@@ -272,27 +272,27 @@ Namespace Win.OLAP
                     End If
 
                     '#Transparency
-                    If Me.PivotGraphSetting.PlotArea.Transparency IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.Transparency IsNot Nothing Then
                         ' The range check keeps CByte below from overflowing. A stored Alpha of
                         ' 256 or -1 leaves every series alpha unchanged instead of raising.
-                        If Not (Me.PivotGraphSetting.PlotArea.Transparency.Alpha < 0 OrElse Me.PivotGraphSetting.PlotArea.Transparency.Alpha > 255) Then
+                        If Not (Me.PivotGraphSetting.PivotGraphPlotArea.Transparency.Alpha < 0 OrElse Me.PivotGraphSetting.PivotGraphPlotArea.Transparency.Alpha > 255) Then
                             If Me.ChartGroups.Group0.ChartData IsNot Nothing AndAlso Me.ChartGroups.Group0.ChartData.SeriesList IsNot Nothing Then
                                 ' Only series already in Group0 at this point get the alpha.
                                 ' Series added later, and all Group1 series, are not touched.
                                 For Each dataSeries In Me.ChartGroups.Group0.ChartData.SeriesList
-                                    dataSeries.FillStyle.Alpha = CByte(Me.PivotGraphSetting.PlotArea.Transparency.Alpha)
+                                    dataSeries.FillStyle.Alpha = CByte(Me.PivotGraphSetting.PivotGraphPlotArea.Transparency.Alpha)
                                 Next
                             End If
                         End If
                         ' Opaque is applied even when Alpha is out of range.
-                        Me.ChartArea.PlotArea.Opaque = Me.PivotGraphSetting.PlotArea.Transparency.Opaque
+                        Me.ChartArea.PlotArea.Opaque = Me.PivotGraphSetting.PivotGraphPlotArea.Transparency.Opaque
                     End If
                 End If
 
                 '#Header
-                If Me.PivotGraphSetting.Header IsNot Nothing Then
-                    If Me.PivotGraphSetting.Header.Style IsNot Nothing Then
-                        Dim headerStyle As PivotGraphStyle = Me.PivotGraphSetting.Header.Style
+                If Me.PivotGraphSetting.PivotGraphHeader IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphHeader.PivotGraphStyle IsNot Nothing Then
+                        Dim headerStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphHeader.PivotGraphStyle
                         Me.Header.Style.BackColor = headerStyle.BackColor
                         Me.Header.Style.BackColor2 = headerStyle.BackColor2
                         Me.Header.Style.Font = headerStyle.Font
@@ -312,8 +312,8 @@ Namespace Win.OLAP
                         Me.Header.Style.Rotation = RotationEnum.Rotate0
                         If Not (headerStyle.Rotation < 0 OrElse headerStyle.Rotation > 3) Then Me.Header.Style.Rotation = CType(headerStyle.Rotation, RotationEnum)
                     End If
-                    If Me.PivotGraphSetting.Header.Title IsNot Nothing Then
-                        Dim headerTitle As PivotGraphTitle = Me.PivotGraphSetting.Header.Title
+                    If Me.PivotGraphSetting.PivotGraphHeader.PivotGraphTitle IsNot Nothing Then
+                        Dim headerTitle As PivotGraphTitle = Me.PivotGraphSetting.PivotGraphHeader.PivotGraphTitle
                         Me.Header.Text = headerTitle.Text
                         Me.Header.Compass = CompassEnum.East
                         Select Case headerTitle.Compass
@@ -331,9 +331,9 @@ Namespace Win.OLAP
                 End If
 
                 '#Footer
-                If Me.PivotGraphSetting.Footer IsNot Nothing Then
-                    If Me.PivotGraphSetting.Footer.Style IsNot Nothing Then
-                        Dim footerStyle As PivotGraphStyle = Me.PivotGraphSetting.Footer.Style
+                If Me.PivotGraphSetting.PivotGraphFooter IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphFooter.PivotGraphStyle IsNot Nothing Then
+                        Dim footerStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphFooter.PivotGraphStyle
                         Me.Footer.Style.BackColor = footerStyle.BackColor
                         Me.Footer.Style.BackColor2 = footerStyle.BackColor2
                         Me.Footer.Style.Font = footerStyle.Font
@@ -353,8 +353,8 @@ Namespace Win.OLAP
                         Me.Footer.Style.Rotation = RotationEnum.Rotate0
                         If Not (footerStyle.Rotation < 0 OrElse footerStyle.Rotation > 3) Then Me.Footer.Style.Rotation = CType(footerStyle.Rotation, RotationEnum)
                     End If
-                    If Me.PivotGraphSetting.Footer.Title IsNot Nothing Then
-                        Dim footerTitle As PivotGraphTitle = Me.PivotGraphSetting.Footer.Title
+                    If Me.PivotGraphSetting.PivotGraphFooter.PivotGraphTitle IsNot Nothing Then
+                        Dim footerTitle As PivotGraphTitle = Me.PivotGraphSetting.PivotGraphFooter.PivotGraphTitle
                         Me.Footer.Text = footerTitle.Text
                         Me.Footer.Compass = CompassEnum.East
                         Select Case footerTitle.Compass
@@ -372,9 +372,9 @@ Namespace Win.OLAP
                 End If
 
                 '#Value Label
-                If Me.PivotGraphSetting.Label IsNot Nothing Then
-                    If Me.PivotGraphSetting.Label.Style IsNot Nothing Then
-                        Dim labelStyle As PivotGraphStyle = Me.PivotGraphSetting.Label.Style
+                If Me.PivotGraphSetting.PivotGraphChartLabel IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle IsNot Nothing Then
+                        Dim labelStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle
                         Me.ChartLabels.DefaultLabelStyle.BackColor = labelStyle.BackColor
                         Me.ChartLabels.DefaultLabelStyle.BackColor2 = labelStyle.BackColor2
                         Me.ChartLabels.DefaultLabelStyle.Font = labelStyle.Font
@@ -394,8 +394,8 @@ Namespace Win.OLAP
                         Me.ChartLabels.DefaultLabelStyle.Rotation = RotationEnum.Rotate0
                         If Not (labelStyle.Rotation < 0 OrElse labelStyle.Rotation > 3) Then Me.ChartLabels.DefaultLabelStyle.Rotation = CType(labelStyle.Rotation, RotationEnum)
                     End If
-                    If Me.PivotGraphSetting.Label.LabelProperty IsNot Nothing Then
-                        Dim pivotGraphLabelProperty As PivotGraphLabelProperty = Me.PivotGraphSetting.Label.LabelProperty
+                    If Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty IsNot Nothing Then
+                        Dim pivotGraphLabelProperty As PivotGraphLabelProperty = Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty
                         ' SetChartLabels is called before the loop, so the loop works on the
                         ' labels present after it returns.
                         SetChartLabels()
@@ -431,9 +431,9 @@ Namespace Win.OLAP
                 End If
 
                 '#Legend
-                If Me.PivotGraphSetting.Legend IsNot Nothing Then
-                    If Me.PivotGraphSetting.Legend.Style IsNot Nothing Then
-                        Dim legendStyle As PivotGraphStyle = Me.PivotGraphSetting.Legend.Style
+                If Me.PivotGraphSetting.PivotGraphLegend IsNot Nothing Then
+                    If Me.PivotGraphSetting.PivotGraphLegend.PivotGraphStyle IsNot Nothing Then
+                        Dim legendStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphLegend.PivotGraphStyle
                         Me.Legend.Style.BackColor = legendStyle.BackColor
                         Me.Legend.Style.BackColor2 = legendStyle.BackColor2
                         Me.Legend.Style.Font = legendStyle.Font
@@ -453,8 +453,8 @@ Namespace Win.OLAP
                         Me.Legend.Style.Rotation = RotationEnum.Rotate0
                         If Not (legendStyle.Rotation < 0 OrElse legendStyle.Rotation > 3) Then Me.Legend.Style.Rotation = CType(legendStyle.Rotation, RotationEnum)
                     End If
-                    If Me.PivotGraphSetting.Legend.LegendProperty IsNot Nothing Then
-                        Dim legendProperty As PivotGraphLegendProperty = Me.PivotGraphSetting.Legend.LegendProperty
+                    If Me.PivotGraphSetting.PivotGraphLegend.PivotGraphLegendProperty IsNot Nothing Then
+                        Dim legendProperty As PivotGraphLegendProperty = Me.PivotGraphSetting.PivotGraphLegend.PivotGraphLegendProperty
                         Me.Legend.Text = legendProperty.Text
                         Me.Legend.Compass = CompassEnum.East
                         Select Case legendProperty.Compass
@@ -487,29 +487,29 @@ Namespace Win.OLAP
                 End If
 
                 '#Visual Effects
-                If Me.PivotGraphSetting.VisualEffects IsNot Nothing Then
+                If Me.PivotGraphSetting.PivotGraphVisualEffects IsNot Nothing Then
                     ' Only preset 0 is written. If indexing Presets throws, the outer Catch ends
                     ' the method, and since this is the last section nothing else is skipped.
-                    Me.VisualEffectsData.Presets(0).Enabled = Me.PivotGraphSetting.VisualEffects.Enabled
-                    Me.VisualEffectsData.Presets(0).Shadow.Enabled = Me.PivotGraphSetting.VisualEffects.ShadowEnabled
-                    Me.VisualEffectsData.Presets(0).Shadow.Offset = Me.PivotGraphSetting.VisualEffects.ShadowOffset
-                    Me.VisualEffectsData.Presets(0).Shadow.Transparency = Me.PivotGraphSetting.VisualEffects.ShadowTransparency
-                    Me.VisualEffectsData.Presets(0).Transparency = Me.PivotGraphSetting.VisualEffects.Transparency
-                    Me.VisualEffectsData.Presets(0).Shape.Width = Me.PivotGraphSetting.VisualEffects.ShapeWidth
-                    Me.VisualEffectsData.Presets(0).Shape.Rounding = Me.PivotGraphSetting.VisualEffects.ShapeRounding
-                    Me.VisualEffectsData.Presets(0).Light.Enabled = Me.PivotGraphSetting.VisualEffects.LightEnabled
-                    Me.VisualEffectsData.Presets(0).Light.Intensity = Me.PivotGraphSetting.VisualEffects.LightIntensity
-                    Me.VisualEffectsData.Presets(0).Light.Offset = Me.PivotGraphSetting.VisualEffects.LightOffset
-                    Me.VisualEffectsData.Presets(0).Light.Width = Me.PivotGraphSetting.VisualEffects.LightWidth
-                    Me.VisualEffectsData.Presets(0).Light.Angle = Me.PivotGraphSetting.VisualEffects.LightAngle
-                    Me.VisualEffectsData.Presets(0).Outline.Enabled = Me.PivotGraphSetting.VisualEffects.OutlineEnabled
-                    Me.VisualEffectsData.Presets(0).Outline.Width = Me.PivotGraphSetting.VisualEffects.OutlineWidth
-                    Me.VisualEffectsData.Presets(0).Outline.Transparency = Me.PivotGraphSetting.VisualEffects.OutlineTransparency
+                    Me.VisualEffectsData.Presets(0).Enabled = Me.PivotGraphSetting.PivotGraphVisualEffects.Enabled
+                    Me.VisualEffectsData.Presets(0).Shadow.Enabled = Me.PivotGraphSetting.PivotGraphVisualEffects.ShadowEnabled
+                    Me.VisualEffectsData.Presets(0).Shadow.Offset = Me.PivotGraphSetting.PivotGraphVisualEffects.ShadowOffset
+                    Me.VisualEffectsData.Presets(0).Shadow.Transparency = Me.PivotGraphSetting.PivotGraphVisualEffects.ShadowTransparency
+                    Me.VisualEffectsData.Presets(0).Transparency = Me.PivotGraphSetting.PivotGraphVisualEffects.Transparency
+                    Me.VisualEffectsData.Presets(0).Shape.Width = Me.PivotGraphSetting.PivotGraphVisualEffects.ShapeWidth
+                    Me.VisualEffectsData.Presets(0).Shape.Rounding = Me.PivotGraphSetting.PivotGraphVisualEffects.ShapeRounding
+                    Me.VisualEffectsData.Presets(0).Light.Enabled = Me.PivotGraphSetting.PivotGraphVisualEffects.LightEnabled
+                    Me.VisualEffectsData.Presets(0).Light.Intensity = Me.PivotGraphSetting.PivotGraphVisualEffects.LightIntensity
+                    Me.VisualEffectsData.Presets(0).Light.Offset = Me.PivotGraphSetting.PivotGraphVisualEffects.LightOffset
+                    Me.VisualEffectsData.Presets(0).Light.Width = Me.PivotGraphSetting.PivotGraphVisualEffects.LightWidth
+                    Me.VisualEffectsData.Presets(0).Light.Angle = Me.PivotGraphSetting.PivotGraphVisualEffects.LightAngle
+                    Me.VisualEffectsData.Presets(0).Outline.Enabled = Me.PivotGraphSetting.PivotGraphVisualEffects.OutlineEnabled
+                    Me.VisualEffectsData.Presets(0).Outline.Width = Me.PivotGraphSetting.PivotGraphVisualEffects.OutlineWidth
+                    Me.VisualEffectsData.Presets(0).Outline.Transparency = Me.PivotGraphSetting.PivotGraphVisualEffects.OutlineTransparency
                     Me.VisualEffectsData.Presets(0).Light.Gradient = LightGradientEnum.Linear
                     ' LightGradient 0..2 maps to Linear, SigmaBell and Triangular; other numbers
                     ' keep Linear. LightShape below follows the same rule, with Rectangle as its
                     ' default.
-                    Select Case Me.PivotGraphSetting.VisualEffects.LightGradient
+                    Select Case Me.PivotGraphSetting.PivotGraphVisualEffects.LightGradient
                         Case 0
                             Me.VisualEffectsData.Presets(0).Light.Gradient = LightGradientEnum.Linear
                         Case 1
@@ -518,7 +518,7 @@ Namespace Win.OLAP
                             Me.VisualEffectsData.Presets(0).Light.Gradient = LightGradientEnum.Triangular
                     End Select
                     Me.VisualEffectsData.Presets(0).Light.Shape = LightShapeEnum.Rectangle
-                    Select Case Me.PivotGraphSetting.VisualEffects.LightShape
+                    Select Case Me.PivotGraphSetting.PivotGraphVisualEffects.LightShape
                         Case 0
                             Me.VisualEffectsData.Presets(0).Light.Shape = LightShapeEnum.Rectangle
                         Case 1

@@ -39,7 +39,7 @@ Namespace Win.OLAP
                 ' also removes labels drawn earlier.
                 ChartLabels.LabelsCollection.Clear()
 
-                If Not PivotGraphSetting.Labels.DataLabel.Visible Then Exit Sub
+                If Not PivotGraphSetting.PivotGraphChartLabel.DataLabel.Visible Then Exit Sub
 
                 Total = 0
                 ' This edits the chart's default label style, so every label added after it shares

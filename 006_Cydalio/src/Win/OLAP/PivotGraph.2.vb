@@ -526,9 +526,9 @@ Namespace Win.OLAP
                     If MyGroup.Use3D Then
                         Select Case MyGroup.ChartType
                             Case C1.Win.C1Chart.Chart2DTypeEnum.XYPlot
-                                Me.ChartArea.Style.Margins.Left = mySetting.ChartArea.Margins.Left
-                                Me.ChartArea.Style.Margins.Top = mySetting.ChartArea.Margins.Top
-                                Me.ChartArea.Style.Margins.Right = mySetting.ChartArea.Margins.Right
+                                Me.ChartArea.Style.Margins.Left = mySetting.PivotGraphChartArea.Margins.Left
+                                Me.ChartArea.Style.Margins.Top = mySetting.PivotGraphChartArea.Margins.Top
+                                Me.ChartArea.Style.Margins.Right = mySetting.PivotGraphChartArea.Margins.Right
                             ' Pie and radar always get zero margins here, whatever the saved
                             ' setting holds.
                             Case C1.Win.C1Chart.Chart2DTypeEnum.Pie
@@ -536,9 +536,9 @@ Namespace Win.OLAP
                                 Me.ChartArea.Style.Margins.Top = 0
                                 Me.ChartArea.Style.Margins.Right = 0
                             Case C1.Win.C1Chart.Chart2DTypeEnum.Bar
-                                Me.ChartArea.Style.Margins.Left = mySetting.ChartArea.Margins.Left
-                                Me.ChartArea.Style.Margins.Top = mySetting.ChartArea.Margins.Top
-                                Me.ChartArea.Style.Margins.Right = mySetting.ChartArea.Margins.Right
+                                Me.ChartArea.Style.Margins.Left = mySetting.PivotGraphChartArea.Margins.Left
+                                Me.ChartArea.Style.Margins.Top = mySetting.PivotGraphChartArea.Margins.Top
+                                Me.ChartArea.Style.Margins.Right = mySetting.PivotGraphChartArea.Margins.Right
                                 ' Multi-row 3D bars need room for their depth, so each of the
                                 ' three margins has a floor of 15. A saved left margin of 10
                                 ' becomes 15; a saved 20 stays 20.
@@ -554,17 +554,17 @@ Namespace Win.OLAP
                                     End If
                                 End If
                             Case C1.Win.C1Chart.Chart2DTypeEnum.Area
-                                Me.ChartArea.Style.Margins.Left = mySetting.ChartArea.Margins.Left
-                                Me.ChartArea.Style.Margins.Top = mySetting.ChartArea.Margins.Top
-                                Me.ChartArea.Style.Margins.Right = mySetting.ChartArea.Margins.Right
+                                Me.ChartArea.Style.Margins.Left = mySetting.PivotGraphChartArea.Margins.Left
+                                Me.ChartArea.Style.Margins.Top = mySetting.PivotGraphChartArea.Margins.Top
+                                Me.ChartArea.Style.Margins.Right = mySetting.PivotGraphChartArea.Margins.Right
                             Case C1.Win.C1Chart.Chart2DTypeEnum.Radar
                                 Me.ChartArea.Style.Margins.Left = 0
                                 Me.ChartArea.Style.Margins.Top = 0
                                 Me.ChartArea.Style.Margins.Right = 0
                             Case C1.Win.C1Chart.Chart2DTypeEnum.Step
-                                Me.ChartArea.Style.Margins.Left = mySetting.ChartArea.Margins.Left
-                                Me.ChartArea.Style.Margins.Top = mySetting.ChartArea.Margins.Top
-                                Me.ChartArea.Style.Margins.Right = mySetting.ChartArea.Margins.Right
+                                Me.ChartArea.Style.Margins.Left = mySetting.PivotGraphChartArea.Margins.Left
+                                Me.ChartArea.Style.Margins.Top = mySetting.PivotGraphChartArea.Margins.Top
+                                Me.ChartArea.Style.Margins.Right = mySetting.PivotGraphChartArea.Margins.Right
                         End Select
                     End If
                 End If

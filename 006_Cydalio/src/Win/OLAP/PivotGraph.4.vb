@@ -40,10 +40,10 @@ Namespace Win.OLAP
 
                     ' The 3D switch is read from the first chart group only, while depth,
                     ' elevation and rotation come from the plot area view.
-                    PivotGraphSetting.PlotArea.View3D.Use3D = Me.ChartGroups(0).Use3D
-                    PivotGraphSetting.PlotArea.View3D.Depth = Me.ChartArea.PlotArea.View3D.Depth
-                    PivotGraphSetting.PlotArea.View3D.Elevation = Me.ChartArea.PlotArea.View3D.Elevation
-                    PivotGraphSetting.PlotArea.View3D.Rotation = Me.ChartArea.PlotArea.View3D.Rotation
+                    PivotGraphSetting.PivotGraphPlotArea.View3D.Use3D = Me.ChartGroups(0).Use3D
+                    PivotGraphSetting.PivotGraphPlotArea.View3D.Depth = Me.ChartArea.PlotArea.View3D.Depth
+                    PivotGraphSetting.PivotGraphPlotArea.View3D.Elevation = Me.ChartArea.PlotArea.View3D.Elevation
+                    PivotGraphSetting.PivotGraphPlotArea.View3D.Rotation = Me.ChartArea.PlotArea.View3D.Rotation
 
                     If Not PivotGraphSetting.ChartGroups Is Nothing AndAlso Not PivotGraphSetting.ChartGroups.IndicatorBarStyle Is Nothing Then
 
@@ -95,15 +95,15 @@ Namespace Win.OLAP
                         End If
                     End If
 
-                    If Not PivotGraphSetting.ChartArea Is Nothing Then
+                    If Not PivotGraphSetting.PivotGraphChartArea Is Nothing Then
 
-                        If Not PivotGraphSetting.ChartArea.Style Is Nothing Then
-                            UpdateStyle(Me.ChartArea.Style, PivotGraphSetting.ChartArea.Style)
+                        If Not PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle Is Nothing Then
+                            UpdateStyle(Me.ChartArea.Style, PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle)
                         End If
 
-                        If Not PivotGraphSetting.ChartArea.AxisY Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.AxisY Is Nothing Then
                             Dim AxisY As PivotGraphChartAreaAxis
-                            AxisY = PivotGraphSetting.ChartArea.AxisY
+                            AxisY = PivotGraphSetting.PivotGraphChartArea.AxisY
                             ' The default is written before the range check so that an
                             ' out-of-range rotation saves 0 rather than leaving a value from an
                             ' earlier save. For example, 60 degrees is saved as 0. The Y axis
@@ -132,9 +132,9 @@ Namespace Win.OLAP
                             AxisY.GridlineColor = Me.ChartArea.AxisY.GridMajor.Color
                         End If
 
-                        If Not PivotGraphSetting.ChartArea.AxisY2 Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.AxisY2 Is Nothing Then
                             Dim AxisY2 As PivotGraphChartAreaAxis
-                            AxisY2 = PivotGraphSetting.ChartArea.AxisY2
+                            AxisY2 = PivotGraphSetting.PivotGraphChartArea.AxisY2
                             AxisY2.Rotation = 0
                             If Me.ChartArea.AxisY2.AnnotationRotation >= -140 AndAlso Me.ChartArea.AxisY2.AnnotationRotation <= 140 Then
                                 AxisY2.Rotation = Me.ChartArea.AxisY2.AnnotationRotation
@@ -157,13 +157,13 @@ Namespace Win.OLAP
 
                         End If
 
-                        If Not PivotGraphSetting.ChartArea.AxisX Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.AxisX Is Nothing Then
                             ' This inner Try keeps a failure while reading the X axis from
                             ' stopping the plot area, titles, labels, legend and data series from
                             ' being saved.
                             Try
                                 Dim AxisX As PivotGraphChartAreaAxis
-                                AxisX = PivotGraphSetting.ChartArea.AxisX
+                                AxisX = PivotGraphSetting.PivotGraphChartArea.AxisX
                                 AxisX.Rotation = 0
                                 If Me.ChartArea.AxisX.AnnotationRotation >= -140 AndAlso Me.ChartArea.AxisX.AnnotationRotation <= 140 Then
                                     AxisX.Rotation = Me.ChartArea.AxisX.AnnotationRotation
@@ -183,11 +183,11 @@ Namespace Win.OLAP
 
                     End If
 
-                    If Not PivotGraphSetting.PlotArea Is Nothing Then
+                    If Not PivotGraphSetting.PivotGraphPlotArea Is Nothing Then
 
-                        If Not PivotGraphSetting.PlotArea.Style Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle Is Nothing Then
                             Dim PlotAreaStyle As PivotGraphStyle
-                            PlotAreaStyle = PivotGraphSetting.PlotArea.Style
+                            PlotAreaStyle = PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle
                             PlotAreaStyle.BackColor = Me.ChartArea.PlotArea.BackColor
                             PlotAreaStyle.BackColor2 = Me.ChartArea.PlotArea.BackColor2
                             PlotAreaStyle.ForeColor = Me.ChartArea.PlotArea.ForeColor
@@ -205,9 +205,9 @@ Namespace Win.OLAP
                             End If
                         End If
 
-                        If Not PivotGraphSetting.PlotArea.Bar Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.Bar Is Nothing Then
                             Dim PlotAreaBar As PivotGraphPlotAreaBar
-                            PlotAreaBar = PivotGraphSetting.PlotArea.Bar
+                            PlotAreaBar = PivotGraphSetting.PivotGraphPlotArea.Bar
                             ' Appearance is kept only in the range 0 to 3 and otherwise saved as
                             ' 0. Cluster overlap and width are kept only in the range 0 to 100 and
                             ' otherwise fall back to 0 and 50.
@@ -226,9 +226,9 @@ Namespace Win.OLAP
                             PlotAreaBar.VaryColors = Me.ChartGroups.Group0.Bar.VaryColors
                         End If
 
-                        If Not PivotGraphSetting.PlotArea.Pie Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.Pie Is Nothing Then
                             Dim PlotAreaPie As PivotGraphPlotAreaPie
-                            PlotAreaPie = PivotGraphSetting.PlotArea.Pie
+                            PlotAreaPie = PivotGraphSetting.PivotGraphPlotArea.Pie
                             ' All three pie values fall back to 0. Inner radius and other offset
                             ' are kept in the range 0 to 100, and thickness in the range 0 to 66.
                             ' For example, a thickness of 80 is saved as 0.
@@ -246,30 +246,30 @@ Namespace Win.OLAP
                             End If
                         End If
 
-                        If Not PivotGraphSetting.PlotArea.Palette Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.Palette Is Nothing Then
                             If Not Me.ChartGroups.Group0.ChartData Is Nothing AndAlso Not Me.ChartGroups.Group0.ChartData.SeriesList Is Nothing Then
                                 Dim Series As ChartDataSeries
                                 For Each Series In Me.ChartGroups.Group0.ChartData.SeriesList
                                     ' Exit For limits this to the first series, so only that
                                     ' series' line colour is added to the palette.
-                                    PivotGraphSetting.PlotArea.Palette.AddColor(Series.LineStyle.Color)
+                                    PivotGraphSetting.PivotGraphPlotArea.Palette.AddColor(Series.LineStyle.Color)
                                     Exit For
                                 Next
                             End If
                             ' AlternateBackground is copied even when Group0 has no chart data or
                             ' series list.
-                            PivotGraphSetting.PlotArea.Palette.AlternateBackground = Me.ChartArea.PlotArea.AlternateBackground
+                            PivotGraphSetting.PivotGraphPlotArea.Palette.AlternateBackground = Me.ChartArea.PlotArea.AlternateBackground
                         End If
 
                     End If
 
-                    If Not PivotGraphSetting.Header Is Nothing Then
-                        If Not PivotGraphSetting.Header.Style Is Nothing Then
-                            UpdateStyle(Me.Header.Style, PivotGraphSetting.Header.Style)
+                    If Not PivotGraphSetting.PivotGraphHeader Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphHeader.PivotGraphStyle Is Nothing Then
+                            UpdateStyle(Me.Header.Style, PivotGraphSetting.PivotGraphHeader.PivotGraphStyle)
                         End If
-                        If Not PivotGraphSetting.Header.Title Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphHeader.PivotGraphTitle Is Nothing Then
                             Dim HeaderTitle As PivotGraphTitle
-                            HeaderTitle = PivotGraphSetting.Header.Title
+                            HeaderTitle = PivotGraphSetting.PivotGraphHeader.PivotGraphTitle
                             HeaderTitle.Text = Me.Header.Text
                             ' Header compass values 0 to 3 map to North, South, East and West. Any
                             ' other value is saved as East. The footer below uses the same
@@ -289,13 +289,13 @@ Namespace Win.OLAP
                         End If
                     End If
 
-                    If Not PivotGraphSetting.Footer Is Nothing Then
-                        If Not PivotGraphSetting.Footer.Style Is Nothing Then
-                            UpdateStyle(Me.Footer.Style, PivotGraphSetting.Footer.Style)
+                    If Not PivotGraphSetting.PivotGraphFooter Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphFooter.PivotGraphStyle Is Nothing Then
+                            UpdateStyle(Me.Footer.Style, PivotGraphSetting.PivotGraphFooter.PivotGraphStyle)
                         End If
-                        If Not PivotGraphSetting.Footer.Title Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphFooter.PivotGraphTitle Is Nothing Then
                             Dim FooterTitle As PivotGraphTitle
-                            FooterTitle = PivotGraphSetting.Footer.Title
+                            FooterTitle = PivotGraphSetting.PivotGraphFooter.PivotGraphTitle
                             FooterTitle.Text = Me.Footer.Text
                             FooterTitle.Compass = PivotGraphCompass.East
                             Select Case CInt(Me.Footer.Compass)
@@ -312,27 +312,27 @@ Namespace Win.OLAP
                         End If
                     End If
 
-                    If Not PivotGraphSetting.ChartLabels Is Nothing Then
-                        If Not PivotGraphSetting.ChartLabels.Style Is Nothing Then
-                            UpdateStyle(Me.ChartLabels.DefaultLabelStyle, PivotGraphSetting.ChartLabels.Style)
+                    If Not PivotGraphSetting.PivotGraphChartLabel Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle Is Nothing Then
+                            UpdateStyle(Me.ChartLabels.DefaultLabelStyle, PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle)
                         End If
                         ' Visible records whether the chart has any labels at all. Only the first
                         ' label's compass, text and offset are saved.
-                        If Not PivotGraphSetting.ChartLabels.Label Is Nothing Then PivotGraphSetting.ChartLabels.Label.Visible = (Me.ChartLabels.LabelsCollection.Count > 0)
+                        If Not PivotGraphSetting.PivotGraphChartLabel.Label Is Nothing Then PivotGraphSetting.PivotGraphChartLabel.Label.Visible = (Me.ChartLabels.LabelsCollection.Count > 0)
                         If Me.ChartLabels.LabelsCollection.Count > 0 Then
-                            PivotGraphSetting.ChartLabels.Label.Compass = CInt(Me.ChartLabels.LabelsCollection(0).Compass)
-                            PivotGraphSetting.ChartLabels.Label.Text = Me.ChartLabels.LabelsCollection(0).Text
-                            PivotGraphSetting.ChartLabels.Label.Offset = Me.ChartLabels.LabelsCollection(0).Offset
+                            PivotGraphSetting.PivotGraphChartLabel.Label.Compass = CInt(Me.ChartLabels.LabelsCollection(0).Compass)
+                            PivotGraphSetting.PivotGraphChartLabel.Label.Text = Me.ChartLabels.LabelsCollection(0).Text
+                            PivotGraphSetting.PivotGraphChartLabel.Label.Offset = Me.ChartLabels.LabelsCollection(0).Offset
                         End If
                     End If
 
-                    If Not PivotGraphSetting.Legend Is Nothing Then
-                        If Not PivotGraphSetting.Legend.Style Is Nothing Then
-                            UpdateStyle(Me.Legend.Style, PivotGraphSetting.Legend.Style)
+                    If Not PivotGraphSetting.PivotGraphLegend Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphLegend.PivotGraphStyle Is Nothing Then
+                            UpdateStyle(Me.Legend.Style, PivotGraphSetting.PivotGraphLegend.PivotGraphStyle)
                         End If
-                        If Not PivotGraphSetting.Legend.LegendProperty Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphLegend.PivotGraphLegendProperty Is Nothing Then
                             Dim LegendProperty As PivotGraphLegendProperty
-                            LegendProperty = PivotGraphSetting.Legend.LegendProperty
+                            LegendProperty = PivotGraphSetting.PivotGraphLegend.PivotGraphLegendProperty
                             LegendProperty.Text = Me.Legend.Text
                             ' Legend compass and orientation are stored as integers cast from the
                             ' enum values, so reading them back depends on the enum order staying
