@@ -127,25 +127,25 @@ Partial Public Class PivotTableWindow
             Case RBParameters_0315_Average.Checked
                 ' This is 0.315 × Average; for example, an average of 200 gives 63.
                 analysis.ReferenceValue = stats.Average * (1 - 0.685)
-                analysis.Balance = BalanceValueTypeEnum.Average0315
+                analysis.Balance = BalanceValueTypeEnum.Average_68_LOW
                 RMParameters.Text = RBParameters_0315_Average.Text
 
             Case RBParameters_1685_Average.Checked
                 ' For example, an average of 200 gives 337.
                 analysis.ReferenceValue = stats.Average * 1.685
-                analysis.Balance = BalanceValueTypeEnum.Average1685
+                analysis.Balance = BalanceValueTypeEnum.Average_68_HIGH
                 RMParameters.Text = RBParameters_1685_Average.Text
 
             Case RBParameters_005_Average.Checked
                 ' This is 0.05 × Average; for example, an average of 200 gives 10.
                 analysis.ReferenceValue = stats.Average * (1 - 0.95)
-                analysis.Balance = BalanceValueTypeEnum.Average005
+                analysis.Balance = BalanceValueTypeEnum.Average_95_LOW
                 RMParameters.Text = RBParameters_005_Average.Text
 
             Case RBParameters_195Average.Checked
                 ' For example, an average of 200 gives 390.
                 analysis.ReferenceValue = stats.Average * 1.95
-                analysis.Balance = BalanceValueTypeEnum.Average195
+                analysis.Balance = BalanceValueTypeEnum.Average_95_HIGH
                 RMParameters.Text = RBParameters_195Average.Text
 
             Case RBParameters_Average_STdDev.Checked
@@ -173,22 +173,22 @@ Partial Public Class PivotTableWindow
             Case RBParameters_20_Maximum.Checked
                 ' For example, a maximum of 500 gives 100.
                 analysis.ReferenceValue = 0.2 * stats.Maximum
-                analysis.Balance = BalanceValueTypeEnum.Maximum20
+                analysis.Balance = BalanceValueTypeEnum.Max_20
                 RMParameters.Text = RBParameters_20_Maximum.Text
 
             Case RBParameters_40_Maximum.Checked
                 analysis.ReferenceValue = 0.4 * stats.Maximum
-                analysis.Balance = BalanceValueTypeEnum.Maximum40
+                analysis.Balance = BalanceValueTypeEnum.Max_40
                 RMParameters.Text = RBParameters_40_Maximum.Text
 
             Case RBParameters_60_Maximum.Checked
                 analysis.ReferenceValue = 0.6 * stats.Maximum
-                analysis.Balance = BalanceValueTypeEnum.Maximum60
+                analysis.Balance = BalanceValueTypeEnum.Max_60
                 RMParameters.Text = RBParameters_60_Maximum.Text
 
             Case RBParameters_80_Maximum.Checked
                 analysis.ReferenceValue = 0.8 * stats.Maximum
-                analysis.Balance = BalanceValueTypeEnum.Maximum80
+                analysis.Balance = BalanceValueTypeEnum.Max_80
                 RMParameters.Text = RBParameters_80_Maximum.Text
         End Select
 

@@ -195,7 +195,7 @@ Partial Public Class PowerPanels
 
         RSBDistributionSelected.Items.Add(MyMenu)
 
-        Call Me.UpdateDistributionRibbon()
+        Call Me.SetDistributionButtons()
 
     End Sub
 

@@ -13,7 +13,7 @@ Partial Public Class PowerPanels
         Get
             Dim MyDistributionAnalysis As PivotTable
 
-            MyDistributionAnalysis = CType(CurrentDocument, PivotTable)
+            MyDistributionAnalysis = Me.PivotTable
 
             If MyDistributionAnalysis Is Nothing Then
                 Return Nothing
@@ -76,7 +76,7 @@ Partial Public Class PowerPanels
         RSBDistributionSelected.Tag = Nothing
         RSBDistributionSelected.Items.Clear()
 
-        MyPivotTable = CType(CurrentDocument, PivotTable)
+        MyPivotTable = Me.PivotTable
 
         ' Every early exit still calls SetDistributionButtons, so the buttons reflect the reset,
         ' empty state.

@@ -65,40 +65,40 @@ Partial Public Class PowerPanels
                 myBalanceValueType = BalanceValueTypeEnum.Median
                 myChanged = True
             Case MySender Is RBParameters_0315_Average
-                myBalanceValueType = BalanceValueTypeEnum.Average0315
+                myBalanceValueType = BalanceValueTypeEnum.Average_68_LOW
                 myChanged = True
             Case MySender Is RBParameters_1685_Average
-                myBalanceValueType = BalanceValueTypeEnum.Average1685
+                myBalanceValueType = BalanceValueTypeEnum.Average_68_HIGH
                 myChanged = True
             Case MySender Is RBParameters_005_Average
-                myBalanceValueType = BalanceValueTypeEnum.Average005
+                myBalanceValueType = BalanceValueTypeEnum.Average_95_LOW
                 myChanged = True
             Case MySender Is RBParameters_195Average
-                myBalanceValueType = BalanceValueTypeEnum.Average195
+                myBalanceValueType = BalanceValueTypeEnum.Average_95_HIGH
                 myChanged = True
             Case MySender Is RBParameters_Average_STdDev
-                myBalanceValueType = BalanceValueTypeEnum.AverageStdDev
+                myBalanceValueType = BalanceValueTypeEnum.StdDev_1_LOW
                 myChanged = True
             Case MySender Is RBParameters_Average_And_StdDev
-                myBalanceValueType = BalanceValueTypeEnum.AverageAndStdDev
+                myBalanceValueType = BalanceValueTypeEnum.StdDev_1_HIGH
                 myChanged = True
             Case MySender Is RBParameters_Average_3_StdDev
-                myBalanceValueType = BalanceValueTypeEnum.Average3StdDev
+                myBalanceValueType = BalanceValueTypeEnum.StdDev_3_LOW
                 myChanged = True
             Case MySender Is RBParameters_Average_And_3_StdDev
-                myBalanceValueType = BalanceValueTypeEnum.AverageAnd3StdDev
+                myBalanceValueType = BalanceValueTypeEnum.StdDev_3_HIGH
                 myChanged = True
             Case MySender Is RBParameters_20_Maximum
-                myBalanceValueType = BalanceValueTypeEnum.Maximum20
+                myBalanceValueType = BalanceValueTypeEnum.Max_20
                 myChanged = True
             Case MySender Is RBParameters_40_Maximum
-                myBalanceValueType = BalanceValueTypeEnum.Maximum40
+                myBalanceValueType = BalanceValueTypeEnum.Max_40
                 myChanged = True
             Case MySender Is RBParameters_60_Maximum
-                myBalanceValueType = BalanceValueTypeEnum.Maximum60
+                myBalanceValueType = BalanceValueTypeEnum.Max_60
                 myChanged = True
             Case MySender Is RBParameters_80_Maximum
-                myBalanceValueType = BalanceValueTypeEnum.Maximum80
+                myBalanceValueType = BalanceValueTypeEnum.Max_80
                 myChanged = True
         End Select
 
@@ -106,18 +106,18 @@ Partial Public Class PowerPanels
         ' enum value.
         RBParameters_Mean.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Mean)
         RBParameters_Median.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Median)
-        RBParameters_0315_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average0315)
-        RBParameters_1685_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average1685)
-        RBParameters_005_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average005)
-        RBParameters_195Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average195)
-        RBParameters_Average_STdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageStdDev)
-        RBParameters_Average_And_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageAndStdDev)
-        RBParameters_Average_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average3StdDev)
-        RBParameters_Average_And_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.AverageAnd3StdDev)
-        RBParameters_20_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum20)
-        RBParameters_40_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum40)
-        RBParameters_60_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum60)
-        RBParameters_80_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Maximum80)
+        RBParameters_0315_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average_68_LOW)
+        RBParameters_1685_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average_68_HIGH)
+        RBParameters_005_Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average_95_LOW)
+        RBParameters_195Average.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Average_95_HIGH)
+        RBParameters_Average_STdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.StdDev_1_LOW)
+        RBParameters_Average_And_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.StdDev_1_HIGH)
+        RBParameters_Average_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.StdDev_3_LOW)
+        RBParameters_Average_And_3_StdDev.Pressed = (myBalanceValueType = BalanceValueTypeEnum.StdDev_3_HIGH)
+        RBParameters_20_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_20)
+        RBParameters_40_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_40)
+        RBParameters_60_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_60)
+        RBParameters_80_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_80)
 
         ' ApplyDistributionAnalysisParameters is called only when the chosen type differs from the
         ' open analysis. Re-clicking the active toggle therefore triggers no refresh.
@@ -205,4 +205,67 @@ Partial Public Class PowerPanels
 #Region " PowerPanels internal variables / properties "
 #End Region
 
+    ''' <summary>
+    ''' Writes the ribbon's distribution parameters into the open analysis: the balance value of
+    ''' the pressed parameter button and the reference, low and high area colours.
+    ''' </summary>
+    Private Sub ApplyDistributionAnalysisParameters()
+        Dim myDistributionAnalysis As IDistributionAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
+        If myDistributionAnalysis Is Nothing Then Return
+        Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
+        Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
+        For i As Integer = 0 To myButtons.Length - 1
+            If myButtons(i).Pressed Then myDistributionAnalysis.BalanceValueType = myTypes(i)
+        Next
+        myDistributionAnalysis.ReferenceColor = RCPReferenceColor.Color
+        myDistributionAnalysis.LowColor = RCPLowAreaColor.Color
+        myDistributionAnalysis.HighColor = RCPHighAreaColor.Color
+    End Sub
+
+    ''' <summary>
+    ''' Runs the open analysis again on the pivot table (OnDistributionRun).
+    ''' </summary>
+    Private Sub RefreshDistributionAnalysis()
+        Me.OnDistributionRun(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' The distribution parameter buttons, in the order of DistributionParameterTypes.
+    ''' </summary>
+    Private Function DistributionParameterButtons() As RibbonToggleButton()
+        Return {RBParameters_Mean, RBParameters_Median, RBParameters_0315_Average, RBParameters_1685_Average,
+            RBParameters_005_Average, RBParameters_195Average, RBParameters_Average_STdDev, RBParameters_Average_And_StdDev,
+            RBParameters_Average_3_StdDev, RBParameters_Average_And_3_StdDev, RBParameters_20_Maximum, RBParameters_40_Maximum,
+            RBParameters_60_Maximum, RBParameters_80_Maximum}
+    End Function
+
+    ''' <summary>
+    ''' The balance value each distribution parameter button stands for.
+    ''' </summary>
+    Private Function DistributionParameterTypes() As BalanceValueTypeEnum()
+        Return {BalanceValueTypeEnum.Mean, BalanceValueTypeEnum.Median, BalanceValueTypeEnum.Average_68_LOW,
+            BalanceValueTypeEnum.Average_68_HIGH, BalanceValueTypeEnum.Average_95_LOW, BalanceValueTypeEnum.Average_95_HIGH,
+            BalanceValueTypeEnum.StdDev_1_LOW, BalanceValueTypeEnum.StdDev_1_HIGH, BalanceValueTypeEnum.StdDev_3_LOW,
+            BalanceValueTypeEnum.StdDev_3_HIGH, BalanceValueTypeEnum.Max_20, BalanceValueTypeEnum.Max_40, BalanceValueTypeEnum.Max_60,
+            BalanceValueTypeEnum.Max_80}
+    End Function
+
+    ''' <summary>
+    ''' Shows an analysis on the ribbon: its balance value button pressed and its reference, low
+    ''' and high area colours. A new analysis takes the parameters the ribbon shows instead.
+    ''' </summary>
+    Private Sub SetDistributionAnalysis(ByVal MyDistributionAnalysis As IDistributionAnalysis, ByVal MyIsNew As Boolean)
+        If MyIsNew Then
+            Me.ApplyDistributionAnalysisParameters()
+            Return
+        End If
+        Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
+        Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
+        For i As Integer = 0 To myButtons.Length - 1
+            myButtons(i).Pressed = (myTypes(i) = MyDistributionAnalysis.BalanceValueType)
+        Next
+        RCPReferenceColor.Color = MyDistributionAnalysis.ReferenceColor
+        RCPLowAreaColor.Color = MyDistributionAnalysis.LowColor
+        RCPHighAreaColor.Color = MyDistributionAnalysis.HighColor
+    End Sub
 End Class
