@@ -59,7 +59,7 @@ Namespace Win.OLAP
                     ' Nothing, neither group gets its bar, high-low or pie values, even if
                     ' ChartGroup or ChartGroup2 is stored.
                     Dim chartStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChart.PivotGraphStyle
-                    Me.Style.BackColor = chartStyle.BackColor
+                    Me.Style.BackColor = chartStyle.BackColor1
                     Me.Style.BackColor2 = chartStyle.BackColor2
                     Me.Style.Font = chartStyle.Font
                     Me.Style.ForeColor = chartStyle.ForeColor
@@ -71,17 +71,17 @@ Namespace Win.OLAP
                     ' for the chart area, header, footer, label and legend styles.
                     If Not (chartStyle.BorderStyle < 0 OrElse chartStyle.BorderStyle > 11) Then Me.Style.Border.BorderStyle = CType(chartStyle.BorderStyle, BorderStyleEnum)
                     Me.Style.Border.Color = chartStyle.BorderColor
-                    Me.Style.Border.Thickness = chartStyle.BorderThickness
+                    Me.Style.Border.Thickness = chartStyle.BorderWidth
                     Me.Style.GradientStyle = GradientStyleEnum.None
-                    If Not (chartStyle.GradientStyle < 0 OrElse chartStyle.GradientStyle > 10) Then Me.Style.GradientStyle = CType(chartStyle.GradientStyle, GradientStyleEnum)
+                    If Not (chartStyle.Gradient < 0 OrElse chartStyle.Gradient > 10) Then Me.Style.GradientStyle = CType(chartStyle.Gradient, GradientStyleEnum)
                     Me.Style.HatchStyle = HatchStyleEnum.None
                     ' HatchStyle accepts -1 through 52, unlike the other ranges here, which start
                     ' at 0.
-                    If Not (chartStyle.HatchStyle < -1 OrElse chartStyle.HatchStyle > 52) Then Me.Style.HatchStyle = CType(chartStyle.HatchStyle, HatchStyleEnum)
+                    If Not (chartStyle.Hatch < -1 OrElse chartStyle.Hatch > 52) Then Me.Style.HatchStyle = CType(chartStyle.Hatch, HatchStyleEnum)
                     Me.Style.HorizontalAlignment = AlignHorzEnum.General
-                    If Not (chartStyle.HorizontalAlignment < 0 OrElse chartStyle.HorizontalAlignment > 4) Then Me.Style.HorizontalAlignment = CType(chartStyle.HorizontalAlignment, AlignHorzEnum)
+                    If Not (chartStyle.Horizontal < 0 OrElse chartStyle.Horizontal > 4) Then Me.Style.HorizontalAlignment = CType(chartStyle.Horizontal, AlignHorzEnum)
                     Me.Style.VerticalAlignment = AlignVertEnum.Center
-                    If Not (chartStyle.VerticalAlignment < 0 OrElse chartStyle.VerticalAlignment > 2) Then Me.Style.VerticalAlignment = CType(chartStyle.VerticalAlignment, AlignVertEnum)
+                    If Not (chartStyle.Vertical < 0 OrElse chartStyle.Vertical > 2) Then Me.Style.VerticalAlignment = CType(chartStyle.Vertical, AlignVertEnum)
                     Me.Style.Rotation = RotationEnum.Rotate0
                     If Not (chartStyle.Rotation < 0 OrElse chartStyle.Rotation > 3) Then Me.Style.Rotation = CType(chartStyle.Rotation, RotationEnum)
 
@@ -123,22 +123,22 @@ Namespace Win.OLAP
                     '#ChartArea Style
                     If Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle IsNot Nothing Then
                         Dim areaStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle
-                        Me.ChartArea.Style.BackColor = areaStyle.BackColor
+                        Me.ChartArea.Style.BackColor = areaStyle.BackColor1
                         Me.ChartArea.Style.BackColor2 = areaStyle.BackColor2
                         Me.ChartArea.Style.Font = areaStyle.Font
                         Me.ChartArea.Style.ForeColor = areaStyle.ForeColor
                         Me.ChartArea.Style.Border.BorderStyle = BorderStyleEnum.None
                         If Not (areaStyle.BorderStyle < 0 OrElse areaStyle.BorderStyle > 11) Then Me.ChartArea.Style.Border.BorderStyle = CType(areaStyle.BorderStyle, BorderStyleEnum)
                         Me.ChartArea.Style.Border.Color = areaStyle.BorderColor
-                        Me.ChartArea.Style.Border.Thickness = areaStyle.BorderThickness
+                        Me.ChartArea.Style.Border.Thickness = areaStyle.BorderWidth
                         Me.ChartArea.Style.GradientStyle = GradientStyleEnum.None
-                        If Not (areaStyle.GradientStyle < 0 OrElse areaStyle.GradientStyle > 10) Then Me.ChartArea.Style.GradientStyle = CType(areaStyle.GradientStyle, GradientStyleEnum)
+                        If Not (areaStyle.Gradient < 0 OrElse areaStyle.Gradient > 10) Then Me.ChartArea.Style.GradientStyle = CType(areaStyle.Gradient, GradientStyleEnum)
                         Me.ChartArea.Style.HatchStyle = HatchStyleEnum.None
-                        If Not (areaStyle.HatchStyle < -1 OrElse areaStyle.HatchStyle > 52) Then Me.ChartArea.Style.HatchStyle = CType(areaStyle.HatchStyle, HatchStyleEnum)
+                        If Not (areaStyle.Hatch < -1 OrElse areaStyle.Hatch > 52) Then Me.ChartArea.Style.HatchStyle = CType(areaStyle.Hatch, HatchStyleEnum)
                         Me.ChartArea.Style.HorizontalAlignment = AlignHorzEnum.General
-                        If Not (areaStyle.HorizontalAlignment < 0 OrElse areaStyle.HorizontalAlignment > 4) Then Me.ChartArea.Style.HorizontalAlignment = CType(areaStyle.HorizontalAlignment, AlignHorzEnum)
+                        If Not (areaStyle.Horizontal < 0 OrElse areaStyle.Horizontal > 4) Then Me.ChartArea.Style.HorizontalAlignment = CType(areaStyle.Horizontal, AlignHorzEnum)
                         Me.ChartArea.Style.VerticalAlignment = AlignVertEnum.Center
-                        If Not (areaStyle.VerticalAlignment < 0 OrElse areaStyle.VerticalAlignment > 2) Then Me.ChartArea.Style.VerticalAlignment = CType(areaStyle.VerticalAlignment, AlignVertEnum)
+                        If Not (areaStyle.Vertical < 0 OrElse areaStyle.Vertical > 2) Then Me.ChartArea.Style.VerticalAlignment = CType(areaStyle.Vertical, AlignVertEnum)
                         Me.ChartArea.Style.Rotation = RotationEnum.Rotate0
                         If Not (areaStyle.Rotation < 0 OrElse areaStyle.Rotation > 3) Then Me.ChartArea.Style.Rotation = CType(areaStyle.Rotation, RotationEnum)
                     End If
@@ -232,13 +232,13 @@ Namespace Win.OLAP
                         Dim plotStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle
                         ' The plot area takes only colours, gradient and hatch. Its style's font,
                         ' border, alignment and rotation are not read.
-                        Me.ChartArea.PlotArea.BackColor = plotStyle.BackColor
+                        Me.ChartArea.PlotArea.BackColor = plotStyle.BackColor1
                         Me.ChartArea.PlotArea.BackColor2 = plotStyle.BackColor2
                         Me.ChartArea.PlotArea.ForeColor = plotStyle.ForeColor
                         Me.ChartArea.PlotArea.GradientStyle = GradientStyleEnum.None
-                        If Not (plotStyle.GradientStyle < 0 OrElse plotStyle.GradientStyle > 10) Then Me.ChartArea.PlotArea.GradientStyle = CType(plotStyle.GradientStyle, GradientStyleEnum)
+                        If Not (plotStyle.Gradient < 0 OrElse plotStyle.Gradient > 10) Then Me.ChartArea.PlotArea.GradientStyle = CType(plotStyle.Gradient, GradientStyleEnum)
                         Me.ChartArea.PlotArea.HatchStyle = HatchStyleEnum.None
-                        If Not (plotStyle.HatchStyle < -1 OrElse plotStyle.HatchStyle > 52) Then Me.ChartArea.PlotArea.HatchStyle = CType(plotStyle.HatchStyle, HatchStyleEnum)
+                        If Not (plotStyle.Hatch < -1 OrElse plotStyle.Hatch > 52) Then Me.ChartArea.PlotArea.HatchStyle = CType(plotStyle.Hatch, HatchStyleEnum)
                     End If
 
                     '#Bar
@@ -293,22 +293,22 @@ Namespace Win.OLAP
                 If Me.PivotGraphSetting.PivotGraphHeader IsNot Nothing Then
                     If Me.PivotGraphSetting.PivotGraphHeader.PivotGraphStyle IsNot Nothing Then
                         Dim headerStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphHeader.PivotGraphStyle
-                        Me.Header.Style.BackColor = headerStyle.BackColor
+                        Me.Header.Style.BackColor = headerStyle.BackColor1
                         Me.Header.Style.BackColor2 = headerStyle.BackColor2
                         Me.Header.Style.Font = headerStyle.Font
                         Me.Header.Style.ForeColor = headerStyle.ForeColor
                         Me.Header.Style.Border.BorderStyle = BorderStyleEnum.None
                         If Not (headerStyle.BorderStyle < 0 OrElse headerStyle.BorderStyle > 11) Then Me.Header.Style.Border.BorderStyle = CType(headerStyle.BorderStyle, BorderStyleEnum)
                         Me.Header.Style.Border.Color = headerStyle.BorderColor
-                        Me.Header.Style.Border.Thickness = headerStyle.BorderThickness
+                        Me.Header.Style.Border.Thickness = headerStyle.BorderWidth
                         Me.Header.Style.GradientStyle = GradientStyleEnum.None
-                        If Not (headerStyle.GradientStyle < 0 OrElse headerStyle.GradientStyle > 10) Then Me.Header.Style.GradientStyle = CType(headerStyle.GradientStyle, GradientStyleEnum)
+                        If Not (headerStyle.Gradient < 0 OrElse headerStyle.Gradient > 10) Then Me.Header.Style.GradientStyle = CType(headerStyle.Gradient, GradientStyleEnum)
                         Me.Header.Style.HatchStyle = HatchStyleEnum.None
-                        If Not (headerStyle.HatchStyle < -1 OrElse headerStyle.HatchStyle > 52) Then Me.Header.Style.HatchStyle = CType(headerStyle.HatchStyle, HatchStyleEnum)
+                        If Not (headerStyle.Hatch < -1 OrElse headerStyle.Hatch > 52) Then Me.Header.Style.HatchStyle = CType(headerStyle.Hatch, HatchStyleEnum)
                         Me.Header.Style.HorizontalAlignment = AlignHorzEnum.General
-                        If Not (headerStyle.HorizontalAlignment < 0 OrElse headerStyle.HorizontalAlignment > 4) Then Me.Header.Style.HorizontalAlignment = CType(headerStyle.HorizontalAlignment, AlignHorzEnum)
+                        If Not (headerStyle.Horizontal < 0 OrElse headerStyle.Horizontal > 4) Then Me.Header.Style.HorizontalAlignment = CType(headerStyle.Horizontal, AlignHorzEnum)
                         Me.Header.Style.VerticalAlignment = AlignVertEnum.Center
-                        If Not (headerStyle.VerticalAlignment < 0 OrElse headerStyle.VerticalAlignment > 2) Then Me.Header.Style.VerticalAlignment = CType(headerStyle.VerticalAlignment, AlignVertEnum)
+                        If Not (headerStyle.Vertical < 0 OrElse headerStyle.Vertical > 2) Then Me.Header.Style.VerticalAlignment = CType(headerStyle.Vertical, AlignVertEnum)
                         Me.Header.Style.Rotation = RotationEnum.Rotate0
                         If Not (headerStyle.Rotation < 0 OrElse headerStyle.Rotation > 3) Then Me.Header.Style.Rotation = CType(headerStyle.Rotation, RotationEnum)
                     End If
@@ -334,22 +334,22 @@ Namespace Win.OLAP
                 If Me.PivotGraphSetting.PivotGraphFooter IsNot Nothing Then
                     If Me.PivotGraphSetting.PivotGraphFooter.PivotGraphStyle IsNot Nothing Then
                         Dim footerStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphFooter.PivotGraphStyle
-                        Me.Footer.Style.BackColor = footerStyle.BackColor
+                        Me.Footer.Style.BackColor = footerStyle.BackColor1
                         Me.Footer.Style.BackColor2 = footerStyle.BackColor2
                         Me.Footer.Style.Font = footerStyle.Font
                         Me.Footer.Style.ForeColor = footerStyle.ForeColor
                         Me.Footer.Style.Border.BorderStyle = BorderStyleEnum.None
                         If Not (footerStyle.BorderStyle < 0 OrElse footerStyle.BorderStyle > 11) Then Me.Footer.Style.Border.BorderStyle = CType(footerStyle.BorderStyle, BorderStyleEnum)
                         Me.Footer.Style.Border.Color = footerStyle.BorderColor
-                        Me.Footer.Style.Border.Thickness = footerStyle.BorderThickness
+                        Me.Footer.Style.Border.Thickness = footerStyle.BorderWidth
                         Me.Footer.Style.GradientStyle = GradientStyleEnum.None
-                        If Not (footerStyle.GradientStyle < 0 OrElse footerStyle.GradientStyle > 10) Then Me.Footer.Style.GradientStyle = CType(footerStyle.GradientStyle, GradientStyleEnum)
+                        If Not (footerStyle.Gradient < 0 OrElse footerStyle.Gradient > 10) Then Me.Footer.Style.GradientStyle = CType(footerStyle.Gradient, GradientStyleEnum)
                         Me.Footer.Style.HatchStyle = HatchStyleEnum.None
-                        If Not (footerStyle.HatchStyle < -1 OrElse footerStyle.HatchStyle > 52) Then Me.Footer.Style.HatchStyle = CType(footerStyle.HatchStyle, HatchStyleEnum)
+                        If Not (footerStyle.Hatch < -1 OrElse footerStyle.Hatch > 52) Then Me.Footer.Style.HatchStyle = CType(footerStyle.Hatch, HatchStyleEnum)
                         Me.Footer.Style.HorizontalAlignment = AlignHorzEnum.General
-                        If Not (footerStyle.HorizontalAlignment < 0 OrElse footerStyle.HorizontalAlignment > 4) Then Me.Footer.Style.HorizontalAlignment = CType(footerStyle.HorizontalAlignment, AlignHorzEnum)
+                        If Not (footerStyle.Horizontal < 0 OrElse footerStyle.Horizontal > 4) Then Me.Footer.Style.HorizontalAlignment = CType(footerStyle.Horizontal, AlignHorzEnum)
                         Me.Footer.Style.VerticalAlignment = AlignVertEnum.Center
-                        If Not (footerStyle.VerticalAlignment < 0 OrElse footerStyle.VerticalAlignment > 2) Then Me.Footer.Style.VerticalAlignment = CType(footerStyle.VerticalAlignment, AlignVertEnum)
+                        If Not (footerStyle.Vertical < 0 OrElse footerStyle.Vertical > 2) Then Me.Footer.Style.VerticalAlignment = CType(footerStyle.Vertical, AlignVertEnum)
                         Me.Footer.Style.Rotation = RotationEnum.Rotate0
                         If Not (footerStyle.Rotation < 0 OrElse footerStyle.Rotation > 3) Then Me.Footer.Style.Rotation = CType(footerStyle.Rotation, RotationEnum)
                     End If
@@ -375,22 +375,22 @@ Namespace Win.OLAP
                 If Me.PivotGraphSetting.PivotGraphChartLabel IsNot Nothing Then
                     If Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle IsNot Nothing Then
                         Dim labelStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphChartLabel.PivotGraphStyle
-                        Me.ChartLabels.DefaultLabelStyle.BackColor = labelStyle.BackColor
+                        Me.ChartLabels.DefaultLabelStyle.BackColor = labelStyle.BackColor1
                         Me.ChartLabels.DefaultLabelStyle.BackColor2 = labelStyle.BackColor2
                         Me.ChartLabels.DefaultLabelStyle.Font = labelStyle.Font
                         Me.ChartLabels.DefaultLabelStyle.ForeColor = labelStyle.ForeColor
                         Me.ChartLabels.DefaultLabelStyle.Border.BorderStyle = BorderStyleEnum.None
                         If Not (labelStyle.BorderStyle < 0 OrElse labelStyle.BorderStyle > 11) Then Me.ChartLabels.DefaultLabelStyle.Border.BorderStyle = CType(labelStyle.BorderStyle, BorderStyleEnum)
                         Me.ChartLabels.DefaultLabelStyle.Border.Color = labelStyle.BorderColor
-                        Me.ChartLabels.DefaultLabelStyle.Border.Thickness = labelStyle.BorderThickness
+                        Me.ChartLabels.DefaultLabelStyle.Border.Thickness = labelStyle.BorderWidth
                         Me.ChartLabels.DefaultLabelStyle.GradientStyle = GradientStyleEnum.None
-                        If Not (labelStyle.GradientStyle < 0 OrElse labelStyle.GradientStyle > 10) Then Me.ChartLabels.DefaultLabelStyle.GradientStyle = CType(labelStyle.GradientStyle, GradientStyleEnum)
+                        If Not (labelStyle.Gradient < 0 OrElse labelStyle.Gradient > 10) Then Me.ChartLabels.DefaultLabelStyle.GradientStyle = CType(labelStyle.Gradient, GradientStyleEnum)
                         Me.ChartLabels.DefaultLabelStyle.HatchStyle = HatchStyleEnum.None
-                        If Not (labelStyle.HatchStyle < -1 OrElse labelStyle.HatchStyle > 52) Then Me.ChartLabels.DefaultLabelStyle.HatchStyle = CType(labelStyle.HatchStyle, HatchStyleEnum)
+                        If Not (labelStyle.Hatch < -1 OrElse labelStyle.Hatch > 52) Then Me.ChartLabels.DefaultLabelStyle.HatchStyle = CType(labelStyle.Hatch, HatchStyleEnum)
                         Me.ChartLabels.DefaultLabelStyle.HorizontalAlignment = AlignHorzEnum.General
-                        If Not (labelStyle.HorizontalAlignment < 0 OrElse labelStyle.HorizontalAlignment > 4) Then Me.ChartLabels.DefaultLabelStyle.HorizontalAlignment = CType(labelStyle.HorizontalAlignment, AlignHorzEnum)
+                        If Not (labelStyle.Horizontal < 0 OrElse labelStyle.Horizontal > 4) Then Me.ChartLabels.DefaultLabelStyle.HorizontalAlignment = CType(labelStyle.Horizontal, AlignHorzEnum)
                         Me.ChartLabels.DefaultLabelStyle.VerticalAlignment = AlignVertEnum.Center
-                        If Not (labelStyle.VerticalAlignment < 0 OrElse labelStyle.VerticalAlignment > 2) Then Me.ChartLabels.DefaultLabelStyle.VerticalAlignment = CType(labelStyle.VerticalAlignment, AlignVertEnum)
+                        If Not (labelStyle.Vertical < 0 OrElse labelStyle.Vertical > 2) Then Me.ChartLabels.DefaultLabelStyle.VerticalAlignment = CType(labelStyle.Vertical, AlignVertEnum)
                         Me.ChartLabels.DefaultLabelStyle.Rotation = RotationEnum.Rotate0
                         If Not (labelStyle.Rotation < 0 OrElse labelStyle.Rotation > 3) Then Me.ChartLabels.DefaultLabelStyle.Rotation = CType(labelStyle.Rotation, RotationEnum)
                     End If
@@ -434,22 +434,22 @@ Namespace Win.OLAP
                 If Me.PivotGraphSetting.PivotGraphLegend IsNot Nothing Then
                     If Me.PivotGraphSetting.PivotGraphLegend.PivotGraphStyle IsNot Nothing Then
                         Dim legendStyle As PivotGraphStyle = Me.PivotGraphSetting.PivotGraphLegend.PivotGraphStyle
-                        Me.Legend.Style.BackColor = legendStyle.BackColor
+                        Me.Legend.Style.BackColor = legendStyle.BackColor1
                         Me.Legend.Style.BackColor2 = legendStyle.BackColor2
                         Me.Legend.Style.Font = legendStyle.Font
                         Me.Legend.Style.ForeColor = legendStyle.ForeColor
                         Me.Legend.Style.Border.BorderStyle = BorderStyleEnum.None
                         If Not (legendStyle.BorderStyle < 0 OrElse legendStyle.BorderStyle > 11) Then Me.Legend.Style.Border.BorderStyle = CType(legendStyle.BorderStyle, BorderStyleEnum)
                         Me.Legend.Style.Border.Color = legendStyle.BorderColor
-                        Me.Legend.Style.Border.Thickness = legendStyle.BorderThickness
+                        Me.Legend.Style.Border.Thickness = legendStyle.BorderWidth
                         Me.Legend.Style.GradientStyle = GradientStyleEnum.None
-                        If Not (legendStyle.GradientStyle < 0 OrElse legendStyle.GradientStyle > 10) Then Me.Legend.Style.GradientStyle = CType(legendStyle.GradientStyle, GradientStyleEnum)
+                        If Not (legendStyle.Gradient < 0 OrElse legendStyle.Gradient > 10) Then Me.Legend.Style.GradientStyle = CType(legendStyle.Gradient, GradientStyleEnum)
                         Me.Legend.Style.HatchStyle = HatchStyleEnum.None
-                        If Not (legendStyle.HatchStyle < -1 OrElse legendStyle.HatchStyle > 52) Then Me.Legend.Style.HatchStyle = CType(legendStyle.HatchStyle, HatchStyleEnum)
+                        If Not (legendStyle.Hatch < -1 OrElse legendStyle.Hatch > 52) Then Me.Legend.Style.HatchStyle = CType(legendStyle.Hatch, HatchStyleEnum)
                         Me.Legend.Style.HorizontalAlignment = AlignHorzEnum.General
-                        If Not (legendStyle.HorizontalAlignment < 0 OrElse legendStyle.HorizontalAlignment > 4) Then Me.Legend.Style.HorizontalAlignment = CType(legendStyle.HorizontalAlignment, AlignHorzEnum)
+                        If Not (legendStyle.Horizontal < 0 OrElse legendStyle.Horizontal > 4) Then Me.Legend.Style.HorizontalAlignment = CType(legendStyle.Horizontal, AlignHorzEnum)
                         Me.Legend.Style.VerticalAlignment = AlignVertEnum.Center
-                        If Not (legendStyle.VerticalAlignment < 0 OrElse legendStyle.VerticalAlignment > 2) Then Me.Legend.Style.VerticalAlignment = CType(legendStyle.VerticalAlignment, AlignVertEnum)
+                        If Not (legendStyle.Vertical < 0 OrElse legendStyle.Vertical > 2) Then Me.Legend.Style.VerticalAlignment = CType(legendStyle.Vertical, AlignVertEnum)
                         Me.Legend.Style.Rotation = RotationEnum.Rotate0
                         If Not (legendStyle.Rotation < 0 OrElse legendStyle.Rotation > 3) Then Me.Legend.Style.Rotation = CType(legendStyle.Rotation, RotationEnum)
                     End If

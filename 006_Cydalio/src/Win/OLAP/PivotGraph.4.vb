@@ -188,20 +188,20 @@ Namespace Win.OLAP
                         If Not PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle Is Nothing Then
                             Dim PlotAreaStyle As PivotGraphStyle
                             PlotAreaStyle = PivotGraphSetting.PivotGraphPlotArea.PivotGraphStyle
-                            PlotAreaStyle.BackColor = Me.ChartArea.PlotArea.BackColor
+                            PlotAreaStyle.BackColor1 = Me.ChartArea.PlotArea.BackColor
                             PlotAreaStyle.BackColor2 = Me.ChartArea.PlotArea.BackColor2
                             PlotAreaStyle.ForeColor = Me.ChartArea.PlotArea.ForeColor
                             ' The gradient style falls back to 0 unless the chart's value, as an
                             ' integer, is between 0 and 10.
-                            PlotAreaStyle.GradientStyle = 0
+                            PlotAreaStyle.Gradient = 0
                             If CInt(Me.ChartArea.PlotArea.GradientStyle) >= 0 AndAlso CInt(Me.ChartArea.PlotArea.GradientStyle) <= 10 Then
-                                PlotAreaStyle.GradientStyle = CInt(Me.ChartArea.PlotArea.GradientStyle)
+                                PlotAreaStyle.Gradient = CInt(Me.ChartArea.PlotArea.GradientStyle)
                             End If
                             ' The hatch style falls back to -1 unless the chart's value, as an
                             ' integer, is between -1 and 52.
-                            PlotAreaStyle.HatchStyle = -1
+                            PlotAreaStyle.Hatch = -1
                             If CInt(Me.ChartArea.PlotArea.HatchStyle) >= -1 AndAlso CInt(Me.ChartArea.PlotArea.HatchStyle) <= 52 Then
-                                PlotAreaStyle.HatchStyle = CInt(Me.ChartArea.PlotArea.HatchStyle)
+                                PlotAreaStyle.Hatch = CInt(Me.ChartArea.PlotArea.HatchStyle)
                             End If
                         End If
 

@@ -15,7 +15,7 @@ Namespace Win.OLAP
         ''' </summary>
         Private Sub UpdateStyle(ByRef MySource As C1.Win.C1Chart.Style, ByRef MyDestination As Cydalio.Common.Graph.PivotGraphStyle)
 
-            MyDestination.BackColor = MySource.BackColor
+            MyDestination.BackColor1 = MySource.BackColor
             MyDestination.BackColor2 = MySource.BackColor2
             MyDestination.ForeColor = MySource.ForeColor
             MyDestination.Font = MySource.Font
@@ -29,28 +29,28 @@ Namespace Win.OLAP
             MyDestination.BorderWidth = MySource.Border.Thickness
 
             ' fill
-            MyDestination.GradientStyle = 0
+            MyDestination.Gradient = 0
             If MySource.GradientStyle >= 0 AndAlso MySource.GradientStyle <= 10 Then
-                MyDestination.GradientStyle = MySource.GradientStyle
+                MyDestination.Gradient = MySource.GradientStyle
             End If
 
             ' The hatch default is -1, not 0, and -1 also passes the range check.
-            MyDestination.HatchStyle = -1
+            MyDestination.Hatch = -1
             If MySource.HatchStyle >= -1 AndAlso MySource.HatchStyle <= 52 Then
-                MyDestination.HatchStyle = MySource.HatchStyle
+                MyDestination.Hatch = MySource.HatchStyle
             End If
 
             ' alignment
-            MyDestination.HorizontalAlignment = 0
+            MyDestination.Horizontal = 0
             If MySource.HorizontalAlignment >= 0 AndAlso MySource.HorizontalAlignment <= 4 Then
-                MyDestination.HorizontalAlignment = MySource.HorizontalAlignment
+                MyDestination.Horizontal = MySource.HorizontalAlignment
             End If
 
             ' The vertical alignment default is 1, unlike the other alignment and rotation
             ' defaults of 0.
-            MyDestination.VerticalAlignment = 1
+            MyDestination.Vertical = 1
             If MySource.VerticalAlignment >= 0 AndAlso MySource.VerticalAlignment <= 2 Then
-                MyDestination.VerticalAlignment = MySource.VerticalAlignment
+                MyDestination.Vertical = MySource.VerticalAlignment
             End If
 
             ' rotation
