@@ -29,8 +29,8 @@ Namespace Win.OLAP
       Get
         ' A missing or empty property counts as False.
         Dim MyProp As PivotProperty = Me.[Property]("ShowPlusMinusImages")
-        If MyProp IsNot Nothing AndAlso MyProp.GetValue() IsNot Nothing Then
-          Return CBool(MyProp.GetValue())
+        If MyProp IsNot Nothing AndAlso MyProp.Value() IsNot Nothing Then
+          Return CBool(MyProp.Value())
         End If
         Return False
       End Get
@@ -87,12 +87,12 @@ Namespace Win.OLAP
         Dim MyProp As PivotProperty = Me.[Property]("IsEditor")
         Dim HasProp As Boolean
         If MyProp IsNot Nothing Then
-          If MyProp.GetValue() IsNot Nothing Then
+          If MyProp.Value() IsNot Nothing Then
             HasProp = True
           End If
         End If
         If HasProp Then
-          Return CBool(MyProp.GetValue())
+          Return CBool(MyProp.Value())
         End If
 
         Return False

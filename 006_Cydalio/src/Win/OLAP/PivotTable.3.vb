@@ -108,7 +108,7 @@ Namespace Win.OLAP
             End Get
             Set(value As Connectors.Olap.FiltersDisplayModeEnum)
                 ' The value is stored as text from value.ToString, not as an enum.
-                Me.PivotProperties.SetValue("FiltersDisplayMode", GetType(String), value.ToString)
+                Me.PivotProperties.SetProperty("FiltersDisplayMode", GetType(String), value.ToString)
             End Set
         End Property
 
@@ -150,7 +150,7 @@ Namespace Win.OLAP
                 Return MyValue
             End Get
             Set(value As CVStrings)
-                Me.PivotProperties.SetValue("PredefinedFilters", GetType(String), value.ToString)
+                Me.PivotProperties.SetProperty("PredefinedFilters", GetType(String), value.ToString)
             End Set
         End Property
 
@@ -181,7 +181,7 @@ Namespace Win.OLAP
             Set(value As Boolean)
                 ' The setting is stored before any query check, so it is kept even when no query
                 ' is re-run.
-                Me.PivotProperties.SetValue("ShowEmptyValuesInRows", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("ShowEmptyValuesInRows", GetType(Boolean), value)
 
                 ' The query text comes from converting the builder to a string. Nothing runs when
                 ' ChekNothing rejects that text.
@@ -218,7 +218,7 @@ Namespace Win.OLAP
             End Get
             Set(value As Boolean)
 
-                Me.PivotProperties.SetValue("ShowIndentInRows", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("ShowIndentInRows", GetType(Boolean), value)
 
                 'This Property has effect only in Grid mode
                 If Me.DisplayMode <> Cydalio.Olap.Data.PivotDisplayMode.Grid Then
@@ -241,7 +241,7 @@ Namespace Win.OLAP
                 Return False
             End Get
             Set(value As Boolean)
-                Me.PivotProperties.SetValue("ShowEmptyValuesInColumns", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("ShowEmptyValuesInColumns", GetType(Boolean), value)
 
                 ' This reads the field, not the overridable ParserBuilder property, so an override
                 ' is not consulted here.
@@ -278,7 +278,7 @@ Namespace Win.OLAP
             Set(value As Boolean)
                 ' Only stores the flag. Unlike the row and column setters, nothing is refreshed or
                 ' re-queried.
-                Me.PivotProperties.SetValue("ShowEmptyValuesInRowsColumns", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("ShowEmptyValuesInRowsColumns", GetType(Boolean), value)
             End Set
         End Property
 

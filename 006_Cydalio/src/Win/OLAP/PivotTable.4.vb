@@ -52,8 +52,8 @@ Partial Public MustInherit Class PivotTable
 
                 ' A missing entry or an entry with no value reads as False. A pivot saved without
                 ' this setting opens with the option off.
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -81,7 +81,7 @@ Partial Public MustInherit Class PivotTable
                 ' after the change, so the saved setting always matches what the parser will use.
                 .ParserProperties.Rows.ShowDistinctMembers = Not .ParserProperties.Rows.ShowDistinctMembers
 
-                .PivotProperties.SetValue("ShowDistinctMembersInRows", GetType(Boolean), .ParserProperties.Rows.ShowDistinctMembers)
+                .PivotProperties.SetProperty("ShowDistinctMembersInRows", GetType(Boolean), .ParserProperties.Rows.ShowDistinctMembers)
 
                 ' The MDX text comes from converting the builder to a string. An empty result
                 ' means there is no query to run, so the changed setting is kept but nothing
@@ -116,8 +116,8 @@ Partial Public MustInherit Class PivotTable
 
                 Prop = .PivotProperties("ShowDistinctMembersInColumns")
 
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -144,7 +144,7 @@ Partial Public MustInherit Class PivotTable
                 ' pivot and the parser agree.
                 .ParserProperties.Columns.ShowDistinctMembers = Not .ParserProperties.Columns.ShowDistinctMembers
 
-                .PivotProperties.SetValue("ShowDistinctMembersInColumns", GetType(Boolean), .ParserProperties.Columns.ShowDistinctMembers)
+                .PivotProperties.SetProperty("ShowDistinctMembersInColumns", GetType(Boolean), .ParserProperties.Columns.ShowDistinctMembers)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -177,8 +177,8 @@ Partial Public MustInherit Class PivotTable
                 Prop = .PivotProperties("ShowDistinctMembersInRowsColumns")
 
                 ' Missing or empty entries default to False.
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -189,7 +189,7 @@ Partial Public MustInherit Class PivotTable
         Set(ByVal value As Boolean)
 
             ' This only stores the setting. It does not touch the parser or re-run the query.
-            Me.PivotProperties.SetValue("ShowDistinctMembersInRowsColumns", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowDistinctMembersInRowsColumns", GetType(Boolean), value)
 
         End Set
 
@@ -213,8 +213,8 @@ Partial Public MustInherit Class PivotTable
                 Prop = .PivotProperties("UseGenerateInRows")
 
                 ' Missing or empty entries default to False.
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -237,7 +237,7 @@ Partial Public MustInherit Class PivotTable
 
                 .ParserProperties.Rows.UseGenerate = Not .ParserProperties.Rows.UseGenerate
 
-                .PivotProperties.SetValue("UseGenerateInRows", GetType(Boolean), .ParserProperties.Rows.UseGenerate)
+                .PivotProperties.SetProperty("UseGenerateInRows", GetType(Boolean), .ParserProperties.Rows.UseGenerate)
 
                 ' Reset runs after the flag changes and before the query text is read, so the row
                 ' axis is rebuilt in the new mode before the MDX is built.
@@ -269,8 +269,8 @@ Partial Public MustInherit Class PivotTable
 
                 Prop = .PivotProperties("UseGenerateInColumns")
 
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -295,7 +295,7 @@ Partial Public MustInherit Class PivotTable
 
                 .ParserProperties.Columns.UseGenerate = Not .ParserProperties.Columns.UseGenerate
 
-                .PivotProperties.SetValue("UseGenerateInColumns", GetType(Boolean), .ParserProperties.Columns.UseGenerate)
+                .PivotProperties.SetProperty("UseGenerateInColumns", GetType(Boolean), .ParserProperties.Columns.UseGenerate)
 
                 ' Same order as the row version: flag, saved setting, axis reset, then MDX.
                 .ParserProperties.Columns.Reset(PivotAxisIndex.Columns, False)
@@ -330,8 +330,8 @@ Partial Public MustInherit Class PivotTable
 
                 Prop = .PivotProperties("UseCrossProductInRows")
 
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With
@@ -355,7 +355,7 @@ Partial Public MustInherit Class PivotTable
 
                 .ParserProperties.Rows.UseCrossProduct = Not .ParserProperties.Rows.UseCrossProduct
 
-                .PivotProperties.SetValue("UseCrossProductInRows", GetType(Boolean), .ParserProperties.Rows.UseCrossProduct)
+                .PivotProperties.SetProperty("UseCrossProductInRows", GetType(Boolean), .ParserProperties.Rows.UseCrossProduct)
 
                 ' Reset after the flag changes, so the rebuilt MDX reflects the new cross product
                 ' mode.
@@ -386,8 +386,8 @@ Partial Public MustInherit Class PivotTable
 
                 Prop = .PivotProperties("UseCrossProductInColumns")
 
-                If (Prop Is Nothing) = False AndAlso (Prop.PropertyValue Is Nothing) = False Then
-                    Return CBool(Prop.PropertyValue)
+                If (Prop Is Nothing) = False AndAlso (Prop.Value Is Nothing) = False Then
+                    Return CBool(Prop.Value)
                 End If
 
             End With

@@ -64,7 +64,7 @@ Partial Public MustInherit Class PivotTable
             End If
         End Get
         Set(ByVal value As Boolean)
-            Me.PivotProperties.SetValue("UseGenerateInRowsColumns", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("UseGenerateInRowsColumns", GetType(Boolean), value)
 
         End Set
     End Property
@@ -88,7 +88,7 @@ Partial Public MustInherit Class PivotTable
             End If
         End Get
         Set(ByVal value As Integer)
-            Me.PivotProperties.SetValue("SortCol", GetType(Integer), value)
+            Me.PivotProperties.SetProperty("SortCol", GetType(Integer), value)
         End Set
     End Property
 
@@ -123,7 +123,7 @@ Partial Public MustInherit Class PivotTable
 
             ' The setting is saved before the command is checked, so it persists even when no
             ' query runs.
-            Me.PivotProperties.SetValue("UseServerFormatting", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("UseServerFormatting", GetType(Boolean), value)
 
             mvarReturnValue = mvarParserBuilder.FullCommand
 

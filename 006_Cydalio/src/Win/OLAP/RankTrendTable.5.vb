@@ -105,7 +105,7 @@ Partial Public MustInherit Class RankTrendTable
         Get
             ' A missing property or one with no value reads as False, so a switch is off until it
             ' has been saved.
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowStatistics"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowStatistics"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = Utility.GetBoolean(prop.Value)
@@ -117,13 +117,13 @@ Partial Public MustInherit Class RankTrendTable
         Set(ByVal value As Boolean)
             ' Each setter stores the value and then refreshes the whole table; setting several
             ' switches in a row refreshes once per switch.
-            Me.PivotProperties.SetPropertyValue("ShowStatistics", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowStatistics", GetType(Boolean), value)
             RefreshTable()
         End Set
     End Property
     Public Property ShowRankBehaviour() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankBehaviour"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankBehaviour"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = Utility.GetBoolean(prop.Value)
@@ -133,13 +133,13 @@ Partial Public MustInherit Class RankTrendTable
             Return result
         End Get
         Set(ByVal value As Boolean)
-            Me.PivotProperties.SetPropertyValue("ShowRankBehaviour", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowRankBehaviour", GetType(Boolean), value)
             RefreshTable()
         End Set
     End Property
     Public Property ShowRankTrend() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowRankTrend"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankTrend"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = Utility.GetBoolean(prop.Value)
@@ -149,13 +149,13 @@ Partial Public MustInherit Class RankTrendTable
             Return result
         End Get
         Set(ByVal value As Boolean)
-            Me.PivotProperties.SetPropertyValue("ShowRankTrend", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowRankTrend", GetType(Boolean), value)
             RefreshTable()
         End Set
     End Property
     Public Property ShowDataBehaviour() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataBehaviour"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataBehaviour"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = Utility.GetBoolean(prop.Value)
@@ -165,13 +165,13 @@ Partial Public MustInherit Class RankTrendTable
             Return result
         End Get
         Set(ByVal value As Boolean)
-            Me.PivotProperties.SetPropertyValue("ShowDataBehaviour", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowDataBehaviour", GetType(Boolean), value)
             RefreshTable()
         End Set
     End Property
     Public Property ShowDataTrend() As Boolean
         Get
-            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.GetProperty("ShowDataTrend"), PivotProperty)
+            Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataTrend"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
                 result = Utility.GetBoolean(prop.Value)
@@ -181,7 +181,7 @@ Partial Public MustInherit Class RankTrendTable
             Return result
         End Get
         Set(ByVal value As Boolean)
-            Me.PivotProperties.SetPropertyValue("ShowDataTrend", GetType(Boolean), value)
+            Me.PivotProperties.SetProperty("ShowDataTrend", GetType(Boolean), value)
             RefreshTable()
         End Set
     End Property
