@@ -96,7 +96,7 @@ Namespace Win.OLAP
                         Me.ChartGroups.Group0.Bar.ClusterOverlap = chartGroup.ClusterOverlap
                         Me.ChartGroups.Group0.HiLoData.FillFalling = chartGroup.FillFalling
                         Me.ChartGroups.Group0.HiLoData.FillTransparent = chartGroup.FillTransparent
-                        Me.ChartGroups.Group0.Pie.OtherOffset = chartGroup.OtherOffset
+                        Me.ChartGroups.Group0.Pie.OtherOffset = chartGroup.Offset
                         Me.ChartGroups.Group0.Pie.InnerRadius = chartGroup.InnerRadius
                         Me.ChartGroups.Group0.Pie.Start = chartGroup.Start
                         Me.ChartGroups.Group0.Pie.ThresholdValue = chartGroup.ThresholdValue
@@ -111,7 +111,7 @@ Namespace Win.OLAP
                         Me.ChartGroups.Group1.Bar.ClusterOverlap = chartGroup.ClusterOverlap
                         Me.ChartGroups.Group1.HiLoData.FillFalling = chartGroup.FillFalling
                         Me.ChartGroups.Group1.HiLoData.FillTransparent = chartGroup.FillTransparent
-                        Me.ChartGroups.Group1.Pie.OtherOffset = chartGroup.OtherOffset
+                        Me.ChartGroups.Group1.Pie.OtherOffset = chartGroup.Offset
                         Me.ChartGroups.Group1.Pie.InnerRadius = chartGroup.InnerRadius
                         Me.ChartGroups.Group1.Pie.Start = chartGroup.Start
                         Me.ChartGroups.Group1.Pie.ThresholdValue = chartGroup.ThresholdValue
@@ -144,8 +144,8 @@ Namespace Win.OLAP
                     End If
 
                     '#X Axis
-                    If Me.PivotGraphSetting.PivotGraphChartArea.AxisX IsNot Nothing Then
-                        Dim axisX As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisX
+                    If Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisX IsNot Nothing Then
+                        Dim axisX As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisX
                         Me.ChartArea.AxisX.AnnotationRotation = 0
                         ' Outside -45..45, the X annotations stay at 0 degrees. The Y and Y2 axes
                         ' accept the wider range -140..140.
@@ -173,8 +173,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Y Axis
-                    If Me.PivotGraphSetting.PivotGraphChartArea.AxisY IsNot Nothing Then
-                        Dim axisY As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisY
+                    If Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY IsNot Nothing Then
+                        Dim axisY As PivotGraphChartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY
                         Me.ChartArea.AxisY.AnnotationRotation = 0
                         If Not (axisY.AnnotationRotation < -140 OrElse axisY.AnnotationRotation > 140) Then Me.ChartArea.AxisY.AnnotationRotation = axisY.AnnotationRotation
                         Me.ChartArea.AxisY.Compass = CompassEnum.West
@@ -204,8 +204,8 @@ Namespace Win.OLAP
                         Try
                             ' Y2 is set only for stack charts. Otherwise its stored values are
                             ' ignored.
-                            If Me.PivotGraphSetting.PivotGraphChartArea.AxisY2 IsNot Nothing Then
-                                chartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.AxisY2
+                            If Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY2 IsNot Nothing Then
+                                chartAreaAxis = Me.PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY2
                                 Me.ChartArea.AxisY2.AnnotationRotation = 0
                                 If Not (chartAreaAxis.AnnotationRotation < -140 OrElse chartAreaAxis.AnnotationRotation > 140) Then Me.ChartArea.AxisY2.AnnotationRotation = chartAreaAxis.AnnotationRotation
                                 Me.ChartArea.AxisY2.Compass = CompassEnum.East
@@ -242,8 +242,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Bar
-                    If Me.PivotGraphSetting.PivotGraphPlotArea.Bar IsNot Nothing Then
-                        Dim plotBar As PivotGraphPlotAreaBar = Me.PivotGraphSetting.PivotGraphPlotArea.Bar
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaBar IsNot Nothing Then
+                        Dim plotBar As PivotGraphPlotAreaBar = Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaBar
                         Me.ChartGroups.Group0.Bar.Appearance = BarAppearanceEnum.Normal
                         If Not (plotBar.Appearance < 0 OrElse plotBar.Appearance > 3) Then Me.ChartGroups.Group0.Bar.Appearance = CType(plotBar.Appearance, BarAppearanceEnum)
                         Me.ChartGroups.Group0.Bar.ClusterWidth = 0
@@ -257,8 +257,8 @@ Namespace Win.OLAP
                     End If
 
                     '#Pie
-                    If Me.PivotGraphSetting.PivotGraphPlotArea.Pie IsNot Nothing Then
-                        Dim plotPie As PivotGraphPlotAreaPie = Me.PivotGraphSetting.PivotGraphPlotArea.Pie
+                    If Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaPie IsNot Nothing Then
+                        Dim plotPie As PivotGraphPlotAreaPie = Me.PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaPie
                         ' The three pie values are reset to 0 before the checks. An out-of-range
                         ' stored value therefore yields 0 and replaces the ChartGroup value
                         ' written above. InnerRadius accepts only 0..66; OtherOffset and Start

@@ -518,7 +518,7 @@ Namespace Win.OLAP
                 ' CType throws if Setting is of another type. The exception is caught, so the
                 ' margins are then left as they are. A Setting of Nothing gives Nothing and skips
                 ' the block.
-                Dim mySetting As PivotGraphSetting = CType(Me.Setting, PivotGraphSetting)
+                Dim mySetting As PivotGraphSetting = CType(Me.PivotGraphSetting, PivotGraphSetting)
 
                 If mySetting IsNot Nothing Then
                     ' Saved margins are applied only to 3D groups. 2D groups keep their current

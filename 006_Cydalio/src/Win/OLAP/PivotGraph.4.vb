@@ -40,10 +40,10 @@ Namespace Win.OLAP
 
                     ' The 3D switch is read from the first chart group only, while depth,
                     ' elevation and rotation come from the plot area view.
-                    PivotGraphSetting.PivotGraphPlotArea.View3D.Use3D = Me.ChartGroups(0).Use3D
-                    PivotGraphSetting.PivotGraphPlotArea.View3D.Depth = Me.ChartArea.PlotArea.View3D.Depth
-                    PivotGraphSetting.PivotGraphPlotArea.View3D.Elevation = Me.ChartArea.PlotArea.View3D.Elevation
-                    PivotGraphSetting.PivotGraphPlotArea.View3D.Rotation = Me.ChartArea.PlotArea.View3D.Rotation
+                    PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaView3D.Use3D = Me.ChartGroups(0).Use3D
+                    PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaView3D.Depth = Me.ChartArea.PlotArea.View3D.Depth
+                    PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaView3D.Elevation = Me.ChartArea.PlotArea.View3D.Elevation
+                    PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaView3D.Rotation = Me.ChartArea.PlotArea.View3D.Rotation
 
                     If Not PivotGraphSetting.ChartGroups Is Nothing AndAlso Not PivotGraphSetting.ChartGroups.IndicatorBarStyle Is Nothing Then
 
@@ -66,13 +66,13 @@ Namespace Win.OLAP
                             ' CInt rounds to the nearest whole number, with halves going to the
                             ' even number. For example, 2.5 becomes 2 and 3.5 becomes 4. The same
                             ' rounding applies to the series offset and symbol size below.
-                            ChartGroup.BubbleMaximumSize = CInt(Me.ChartGroups.Group0.Bubble.MaximumSize)
-                            ChartGroup.BubbleMinimumSize = CInt(Me.ChartGroups.Group0.Bubble.MinimumSize)
+                            ChartGroup.BubbleMax = CInt(Me.ChartGroups.Group0.Bubble.MaximumSize)
+                            ChartGroup.BubbleMin = CInt(Me.ChartGroups.Group0.Bubble.MinimumSize)
 
-                            ChartGroup.PieInnerRadius = Me.ChartGroups.Group0.Pie.InnerRadius
+                            ChartGroup.InnerRadius = Me.ChartGroups.Group0.Pie.InnerRadius
                             ChartGroup.PieThickness = Me.ChartGroups.Group0.Pie.Thickness
-                            ChartGroup.PieOtherOffset = Me.ChartGroups.Group0.Pie.OtherOffset
-                            ChartGroup.PieStart = Me.ChartGroups.Group0.Pie.Start
+                            ChartGroup.Offset = Me.ChartGroups.Group0.Pie.OtherOffset
+                            ChartGroup.Start = Me.ChartGroups.Group0.Pie.Start
 
                         End If
 
@@ -84,13 +84,13 @@ Namespace Win.OLAP
 
                             ChartGroup.ClusterOverlap = Me.ChartGroups.Group1.Bar.ClusterOverlap
                             ChartGroup.ClusterWidth = Me.ChartGroups.Group1.Bar.ClusterWidth
-                            ChartGroup.BubbleMaximumSize = CInt(Me.ChartGroups.Group1.Bubble.MaximumSize)
-                            ChartGroup.BubbleMinimumSize = CInt(Me.ChartGroups.Group1.Bubble.MinimumSize)
+                            ChartGroup.BubbleMax = CInt(Me.ChartGroups.Group1.Bubble.MaximumSize)
+                            ChartGroup.BubbleMin = CInt(Me.ChartGroups.Group1.Bubble.MinimumSize)
 
-                            ChartGroup.PieInnerRadius = Me.ChartGroups.Group1.Pie.InnerRadius
+                            ChartGroup.InnerRadius = Me.ChartGroups.Group1.Pie.InnerRadius
                             ChartGroup.PieThickness = Me.ChartGroups.Group1.Pie.Thickness
-                            ChartGroup.PieOtherOffset = Me.ChartGroups.Group1.Pie.OtherOffset
-                            ChartGroup.PieStart = Me.ChartGroups.Group1.Pie.Start
+                            ChartGroup.Offset = Me.ChartGroups.Group1.Pie.OtherOffset
+                            ChartGroup.Start = Me.ChartGroups.Group1.Pie.Start
 
                         End If
                     End If
@@ -101,16 +101,16 @@ Namespace Win.OLAP
                             UpdateStyle(Me.ChartArea.Style, PivotGraphSetting.PivotGraphChartArea.PivotGraphStyle)
                         End If
 
-                        If Not PivotGraphSetting.PivotGraphChartArea.AxisY Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY Is Nothing Then
                             Dim AxisY As PivotGraphChartAreaAxis
-                            AxisY = PivotGraphSetting.PivotGraphChartArea.AxisY
+                            AxisY = PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY
                             ' The default is written before the range check so that an
                             ' out-of-range rotation saves 0 rather than leaving a value from an
                             ' earlier save. For example, 60 degrees is saved as 0. The Y axis
                             ' accepts -45 to 45, while Y2 and X accept -140 to 140.
-                            AxisY.Rotation = 0
+                            AxisY.AnnotationRotation = 0
                             If Me.ChartArea.AxisY.AnnotationRotation >= -45 AndAlso Me.ChartArea.AxisY.AnnotationRotation <= 45 Then
-                                AxisY.Rotation = Me.ChartArea.AxisY.AnnotationRotation
+                                AxisY.AnnotationRotation = Me.ChartArea.AxisY.AnnotationRotation
                             End If
 
                             ' Compass values other than 0 and 1 are saved as South, so a Y axis
@@ -132,12 +132,12 @@ Namespace Win.OLAP
                             AxisY.GridlineColor = Me.ChartArea.AxisY.GridMajor.Color
                         End If
 
-                        If Not PivotGraphSetting.PivotGraphChartArea.AxisY2 Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY2 Is Nothing Then
                             Dim AxisY2 As PivotGraphChartAreaAxis
-                            AxisY2 = PivotGraphSetting.PivotGraphChartArea.AxisY2
-                            AxisY2.Rotation = 0
+                            AxisY2 = PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisY2
+                            AxisY2.AnnotationRotation = 0
                             If Me.ChartArea.AxisY2.AnnotationRotation >= -140 AndAlso Me.ChartArea.AxisY2.AnnotationRotation <= 140 Then
-                                AxisY2.Rotation = Me.ChartArea.AxisY2.AnnotationRotation
+                                AxisY2.AnnotationRotation = Me.ChartArea.AxisY2.AnnotationRotation
                             End If
 
                             ' Compass values other than 2 and 3 fall back to East.
@@ -157,16 +157,16 @@ Namespace Win.OLAP
 
                         End If
 
-                        If Not PivotGraphSetting.PivotGraphChartArea.AxisX Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisX Is Nothing Then
                             ' This inner Try keeps a failure while reading the X axis from
                             ' stopping the plot area, titles, labels, legend and data series from
                             ' being saved.
                             Try
                                 Dim AxisX As PivotGraphChartAreaAxis
-                                AxisX = PivotGraphSetting.PivotGraphChartArea.AxisX
-                                AxisX.Rotation = 0
+                                AxisX = PivotGraphSetting.PivotGraphChartArea.PivotGraphChartAreaAxisX
+                                AxisX.AnnotationRotation = 0
                                 If Me.ChartArea.AxisX.AnnotationRotation >= -140 AndAlso Me.ChartArea.AxisX.AnnotationRotation <= 140 Then
-                                    AxisX.Rotation = Me.ChartArea.AxisX.AnnotationRotation
+                                    AxisX.AnnotationRotation = Me.ChartArea.AxisX.AnnotationRotation
                                 End If
 
                                 AxisX.Position = PivotGraphCompass.East
@@ -205,9 +205,9 @@ Namespace Win.OLAP
                             End If
                         End If
 
-                        If Not PivotGraphSetting.PivotGraphPlotArea.Bar Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaBar Is Nothing Then
                             Dim PlotAreaBar As PivotGraphPlotAreaBar
-                            PlotAreaBar = PivotGraphSetting.PivotGraphPlotArea.Bar
+                            PlotAreaBar = PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaBar
                             ' Appearance is kept only in the range 0 to 3 and otherwise saved as
                             ' 0. Cluster overlap and width are kept only in the range 0 to 100 and
                             ' otherwise fall back to 0 and 50.
@@ -226,9 +226,9 @@ Namespace Win.OLAP
                             PlotAreaBar.VaryColors = Me.ChartGroups.Group0.Bar.VaryColors
                         End If
 
-                        If Not PivotGraphSetting.PivotGraphPlotArea.Pie Is Nothing Then
+                        If Not PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaPie Is Nothing Then
                             Dim PlotAreaPie As PivotGraphPlotAreaPie
-                            PlotAreaPie = PivotGraphSetting.PivotGraphPlotArea.Pie
+                            PlotAreaPie = PivotGraphSetting.PivotGraphPlotArea.PivotGraphPlotAreaPie
                             ' All three pie values fall back to 0. Inner radius and other offset
                             ' are kept in the range 0 to 100, and thickness in the range 0 to 66.
                             ' For example, a thickness of 80 is saved as 0.

@@ -21,11 +21,11 @@ Partial Public MustInherit Class PivotTable
 
         Try
             ' Check if the predefined style holds any styles
-            If Not MyPivotTableStyles.Styles Is Nothing Then
+            If Not MyPivotTableStyles.PivotStyles Is Nothing Then
 
                 ' Go throw all styles
-                If MyPivotTableStyles.Styles.Count > 0 Then
-                    For Each _pivotStyle As PivotStyle In MyPivotTableStyles.Styles
+                If MyPivotTableStyles.PivotStyles.Count > 0 Then
+                    For Each _pivotStyle As PivotStyle In MyPivotTableStyles.PivotStyles
                         ' Check if the saved style is valid
                         If Not _pivotStyle.Value Is Nothing AndAlso Me.IsValidStyle(CStr(_pivotStyle.Value)) Then
                             ' Get the dimension style

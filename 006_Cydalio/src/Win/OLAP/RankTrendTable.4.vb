@@ -69,7 +69,7 @@ Namespace Win.OLAP
                 Case RankTrendTableEvents.Template
                     ' A template change is only recorded when history already has at least one
                     ' entry, history is on and a query is set.
-                    If Me.TransformationsHistory.Count > 0 AndAlso Me.HistoryOn AndAlso Me.Query IsNot Nothing Then
+                    If Me.TransformationsHistory.Count > 0 AndAlso Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
                         ' TruncateHistory runs before the append, so the new entry goes after
                         ' whatever entries it leaves.
                         Me.TruncateHistory()
@@ -85,7 +85,7 @@ Namespace Win.OLAP
                 Case RankTrendTableEvents.VerticalLines, RankTrendTableEvents.ToColumn, RankTrendTableEvents.BackColor, RankTrendTableEvents.ForeColor
 
                 Case RankTrendTableEvents.ThemeCollection
-                    If Me.HistoryOn AndAlso Me.Query IsNot Nothing Then
+                    If Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
                         Me.TruncateHistory()
                         myNewHistory2 = New PivotHistory
                         myNewHistory2.Query = Me.Query.Clone
