@@ -320,7 +320,7 @@ Partial Public Class AdomdPivotTable
         End If
 
         'Static cells : caption of the parent above the own caption
-        If UsageMode = QueryUsageMode.Report AndAlso GetUserData(e.Row, e.Col) IsNot Nothing Then
+        If QueryUsageMode = QueryUsageMode.Report AndAlso GetUserData(e.Row, e.Col) IsNot Nothing Then
 
             Dim userData As Object = GetUserData(e.Row, e.Col)
 

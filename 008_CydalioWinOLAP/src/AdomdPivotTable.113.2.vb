@@ -22,7 +22,7 @@ Partial Public Class AdomdPivotTable
         OnMeMouseDown(MySender, e)
 
         If e.Button <> MouseButtons.Left Then Exit Sub
-        If UsageMode <> QueryUsageMode.Normal Then Exit Sub
+        If QueryUsageMode <> QueryUsageMode.Normal Then Exit Sub
 
         Dim mRow As Integer = MouseRow
         Dim mCol As Integer = MouseCol

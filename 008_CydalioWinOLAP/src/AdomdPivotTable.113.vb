@@ -35,7 +35,7 @@ Partial Public Class AdomdPivotTable
                     z = Me.GetFlexGridStyle(PivotTableStyles.ColumnHeader)
                     c = Nothing
                     s1 = String.Empty
-                    For Each MyMeasure In Me.Measures
+                    For Each MyMeasure In Me.PivotMeasures
                         If Not MyMeasure.ShowSparkLine Then Continue For
                         ' The column is created only for the first measure with ShowSparkLine.
                         ' Every later measure shares it and only adds its caption. For
@@ -75,7 +75,7 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(rowIndex, c.Index, z1)
                         Else
                             Dim datas As New SparkLineDatas()
-                            For Each measure As PivotMeasure In Me.Measures
+                            For Each measure As PivotMeasure In Me.PivotMeasures
                                 If Not measure.ShowSparkLine Then Continue For
                                 ' Each series is built in two passes. The first counts the
                                 ' matching non-null cells so that Resize can size the array
@@ -145,7 +145,7 @@ Partial Public Class AdomdPivotTable
                     headerStyle = Me.GetFlexGridStyle(PivotTableStyles.ColumnHeader)
                     leftColumn = Nothing
                     captions = String.Empty
-                    For Each measure As PivotMeasure In Me.Measures
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         If Not measure.ShowSparkLine Then Continue For
                         If leftColumn Is Nothing Then leftColumn = Me.Cols.Insert(I)
                         If Not String.IsNullOrEmpty(captions) Then captions = captions & ","
@@ -190,7 +190,7 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(rowIndex, leftColumn.Index, leftStyle)
                         Else
                             Dim datas As New SparkLineDatas()
-                            For Each measure As PivotMeasure In Me.Measures
+                            For Each measure As PivotMeasure In Me.PivotMeasures
                                 If Not measure.ShowSparkLine Then Continue For
                                 Dim count As Integer = 0
                                 For colIndex As Integer = I To Me.Cols.Count - 1
@@ -422,7 +422,7 @@ Partial Public Class AdomdPivotTable
                     headerStyle = Me.GetFlexGridStyle(PivotTableStyles.RowHeader)
                     bottomRow = Nothing
                     captions = String.Empty
-                    For Each measure As PivotMeasure In Me.Measures
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         If Not measure.ShowSparkLine Then Continue For
                         ' The row is created only for the first measure with ShowSparkLine.
                         ' Later measures only add to the caption list.
@@ -454,7 +454,7 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(bottomRow.Index, colIndex, bottomStyle)
                         Else
                             Dim datas As New SparkLineDatas()
-                            For Each measure As PivotMeasure In Me.Measures
+                            For Each measure As PivotMeasure In Me.PivotMeasures
                                 If Not measure.ShowSparkLine Then Continue For
                                 ' The count pass and the fill pass below must use the same row
                                 ' filter and measure match, so that index stays within the
@@ -513,7 +513,7 @@ Partial Public Class AdomdPivotTable
                     headerStyle = Me.GetFlexGridStyle(PivotTableStyles.RowHeader)
                     topRow = Nothing
                     captions = String.Empty
-                    For Each measure As PivotMeasure In Me.Measures
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         If Not measure.ShowSparkLine Then Continue For
                         ' Inserting at J moves every data row down by one. The new row then
                         ' sits at J and is skipped in the scans from J because of its
@@ -556,7 +556,7 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(topRow.Index, colIndex, topStyle)
                         Else
                             Dim datas As New SparkLineDatas()
-                            For Each measure As PivotMeasure In Me.Measures
+                            For Each measure As PivotMeasure In Me.PivotMeasures
                                 If Not measure.ShowSparkLine Then Continue For
                                 Dim count As Integer = 0
                                 For dataRowIndex As Integer = J To Me.Rows.Count - 1

@@ -121,7 +121,7 @@ Partial Public Class AdomdPivotTable
         Dim y As Integer
         Dim myPivotCellNote As PivotCellNote
 
-        If Me.UsageMode = QueryUsageMode.Standard Then
+        If Me.QueryUsageMode = QueryUsageMode.Standard Then
             Try
                 Dim myAdomdCell As Microsoft.AnalysisServices.AdomdClient.Cell = Nothing
                 Dim mySv As Object = Me.Item(MyRow, MyColumn)
@@ -184,7 +184,7 @@ Partial Public Class AdomdPivotTable
                 Return Nothing
             End Try
 
-        ElseIf Me.UsageMode = QueryUsageMode.Static_Cell_Retrieval Then
+        ElseIf Me.QueryUsageMode = QueryUsageMode.Static_Cell_Retrieval Then
             Try
                 Dim myStaticCell As StaticCell = Nothing
                 Dim mySv As Object = Me.Item(MyRow, MyColumn)

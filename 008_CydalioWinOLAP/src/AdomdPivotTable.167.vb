@@ -119,7 +119,7 @@ Partial Public Class AdomdPivotTable
         ' Cleared first so the source's items replace the current ones instead of adding to them.
         Me.PivotStyles.Clear()
         Me.CubeProperties.Clear()
-        Me.Measures.Clear()
+        Me.PivotMeasures.Clear()
 
         xIsCorect = MySource.PivotStyles IsNot Nothing AndAlso MySource.PivotStyles.Count > 0
         If xIsCorect Then
@@ -135,7 +135,7 @@ Partial Public Class AdomdPivotTable
             Next
         End If
 
-        xIsCorect = MySource.Measures IsNot Nothing AndAlso MySource.Measures.Count > 0
+        xIsCorect = MySource.PivotMeasures IsNot Nothing AndAlso MySource.PivotMeasures.Count > 0
         If xIsCorect Then
             For Each xPivotMeasure In MySource.PivotData.Measures
                 Me.PivotMeasures.Add(CloneMeasure(xPivotMeasure))

@@ -53,7 +53,7 @@ Partial Public Class AdomdPivotTable
 
 
                 ' One set of measures is built here and shared by every RangeRow created below.
-                For Each oPivotMeasure As Cydalio.Olap.Data.PivotMeasure In Me.Measures
+                For Each oPivotMeasure As Cydalio.Olap.Data.PivotMeasure In Me.PivotMeasures
                     oMeasures.Add(New RangeMeasure(oPivotMeasure))
                 Next
 
@@ -69,14 +69,14 @@ Partial Public Class AdomdPivotTable
 
                             Dim oPivotMeasureCombo As Cydalio.Olap.Data.PivotMeasure : oPivotMeasureCombo = Nothing
 
-                            If Me.Measures.Count > 1 Then
+                            If Me.PivotMeasures.Count > 1 Then
 
                                 For Each oMember As Member In oTupleRow.Members
                                     ' The measure is identified by its level name. If several
                                     ' members match, the last one wins. If none matches, the combo
                                     ' stays Nothing and the cell is skipped.
                                     If oMember.LevelName = "[Measures].[MeasuresLevel]" Then
-                                        oPivotMeasureCombo = Me.Measures.Item(oMember.Name)
+                                        oPivotMeasureCombo = Me.PivotMeasures.Item(oMember.Name)
                                     End If
                                 Next
 
@@ -84,7 +84,7 @@ Partial Public Class AdomdPivotTable
 
                                 ' With a single measure, every cell is assigned to it without
                                 ' checking the tuple.
-                                oPivotMeasureCombo = Me.Measures.Item(0) 'One Measure only ... Should not have time go here (Abnormal)
+                                oPivotMeasureCombo = Me.PivotMeasures.Item(0) 'One Measure only ... Should not have time go here (Abnormal)
 
                             End If
 
@@ -144,16 +144,16 @@ Partial Public Class AdomdPivotTable
 
                             Dim oPivotMeasureCombo As Cydalio.Olap.Data.PivotMeasure : oPivotMeasureCombo = Nothing
 
-                            If Me.Measures.Count > 1 Then
+                            If Me.PivotMeasures.Count > 1 Then
 
                                 For Each oMember As Member In oTupleRow.Members
                                     If oMember.LevelName = "[Measures].[MeasuresLevel]" Then
-                                        oPivotMeasureCombo = Me.Measures.Item(oMember.Name)
+                                        oPivotMeasureCombo = Me.PivotMeasures.Item(oMember.Name)
                                     End If
                                 Next
                             Else
 
-                                oPivotMeasureCombo = Me.Measures.Item(0) 'One Measure only ... Should not have time go here (Abnormal)
+                                oPivotMeasureCombo = Me.PivotMeasures.Item(0) 'One Measure only ... Should not have time go here (Abnormal)
 
                             End If
 

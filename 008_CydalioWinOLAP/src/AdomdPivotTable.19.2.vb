@@ -45,9 +45,9 @@ Partial Public Class AdomdPivotTable
             cellDisError = CType(_Grid.Styles("DataStyle"), CellStyle)
 
             ' select first measure in case of error
-            If Not Me.Measures Is Nothing AndAlso Me.Measures.Count > 0 Then
+            If Not Me.PivotMeasures Is Nothing AndAlso Me.PivotMeasures.Count > 0 Then
 
-                For Each p As PivotMeasure In Me.Measures
+                For Each p As PivotMeasure In Me.PivotMeasures
                     ' select first measure in case of error
 
                     ColumnMeasureSelect(p)
@@ -87,7 +87,7 @@ Partial Public Class AdomdPivotTable
                     Next
 
                 Case 2
-                    Dim cnt As Integer = Me.Measures.Count
+                    Dim cnt As Integer = Me.PivotMeasures.Count
                     row = prevRow
                     If cnt = 0 Then
                         For x As Integer = 0 To Me.RowHeaderRowCount - 1
@@ -103,7 +103,7 @@ Partial Public Class AdomdPivotTable
                         Next
 
                     ElseIf cnt = 1 Then
-                        PivotMeasure = Me.Measures(0)
+                        PivotMeasure = Me.PivotMeasures(0)
                         ' The measure's own style, keyed by its UniqueName, is used only when the
                         ' grid defines one.
                         If Not _Grid.Styles(PivotMeasure.UniqueName) Is Nothing Then

@@ -10,7 +10,7 @@ Partial Public Class AdomdPivotTable
 
 
     Private Sub PrepareMeasureData()
-        Select Case UsageMode
+        Select Case QueryUsageMode
             Case QueryUsageMode.Standard
                 If mvarCellSet Is Nothing Then
                     Exit Sub

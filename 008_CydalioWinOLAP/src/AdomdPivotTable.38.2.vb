@@ -50,16 +50,16 @@ Partial Public Class AdomdPivotTable
             Case 1
                 Return Nothing
             Case 2
-                If Me.Measures Is Nothing Then
+                If Me.PivotMeasures Is Nothing Then
                     ' An empty result, not Nothing, tells the caller the grid is valid but has
                     ' nothing to chart.
                     Return myPivotGraphData
                 End If
-                If Me.Measures.Count <= 0 Then
+                If Me.PivotMeasures.Count <= 0 Then
                     Return myPivotGraphData
                 End If
 
-                myMeasureCount = Me.Measures.Count
+                myMeasureCount = Me.PivotMeasures.Count
                 myFixedRows = Rows.Fixed
                 myFixedCols = Cols.Fixed
                 mySerieCount = 0

@@ -40,7 +40,7 @@ Partial Public Class AdomdPivotTable
                     ' Nothing are dropped.
                     For Each Measure In XDimensions
                         objPivotMeasure = Nothing
-                        objPivotMeasure = Me.Measures(Measure)
+                        objPivotMeasure = Me.PivotMeasures(Measure)
                         If Not objPivotMeasure Is Nothing Then
                             yMeasures.Add(objPivotMeasure)
                         End If
@@ -48,7 +48,7 @@ Partial Public Class AdomdPivotTable
 
                     For Each Measure1 In YDimensions
                         objPivotMeasure1 = Nothing
-                        objPivotMeasure1 = Me.Measures(Measure1)
+                        objPivotMeasure1 = Me.PivotMeasures(Measure1)
                         If Not objPivotMeasure1 Is Nothing Then
                             xMeasures.Add(objPivotMeasure1)
                         End If
@@ -58,8 +58,8 @@ Partial Public Class AdomdPivotTable
                         Dim data As PivotGraphData = GetPivotGraphData(yMeasures, xMeasures)
                         objGraph.Online = data
                         objGraph.FillChart()
-                    ElseIf Me.Measures.Count > 0 Then
-                        yMeasures.Add(Me.Measures(0))
+                    ElseIf Me.PivotMeasures.Count > 0 Then
+                        yMeasures.Add(Me.PivotMeasures(0))
                         Dim data As PivotGraphData = GetPivotGraphData(yMeasures, xMeasures)
                         objGraph.Online = data
                         objGraph.FillChart()
@@ -69,7 +69,7 @@ Partial Public Class AdomdPivotTable
                     Dim measures As New PivotMeasures
                     For Each Measure In XDimensions
                         objPivotMeasure = Nothing
-                        objPivotMeasure = Me.Measures(Measure)
+                        objPivotMeasure = Me.PivotMeasures(Measure)
                         If Not objPivotMeasure Is Nothing Then
                             measures.Add(objPivotMeasure)
                         End If
@@ -78,8 +78,8 @@ Partial Public Class AdomdPivotTable
                         Dim data As PivotGraphData = GetPivotGraphData(measures)
                         objGraph.Online = data
                         objGraph.FillChart()
-                    ElseIf Me.Measures.Count > 0 Then
-                        measures.Add(Me.Measures(0))
+                    ElseIf Me.PivotMeasures.Count > 0 Then
+                        measures.Add(Me.PivotMeasures(0))
                         Dim data As PivotGraphData = GetPivotGraphData(measures)
                         objGraph.Online = data
                         objGraph.FillChart()

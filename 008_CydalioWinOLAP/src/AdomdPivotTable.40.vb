@@ -33,15 +33,15 @@ Partial Public Class AdomdPivotTable
 
 		' From here on every early exit returns the object created above, still without
 		' dimensions, labels or legends.
-		If Me.Measures Is Nothing Then
+		If Me.PivotMeasures Is Nothing Then
 			Return mvarPivotGraphData
 		End If
 
-		If Me.Measures.Count <= 0 Then
+		If Me.PivotMeasures.Count <= 0 Then
 			Return mvarPivotGraphData
 		End If
 
-		mvarMeasuresCount = Me.Measures.Count
+		mvarMeasuresCount = Me.PivotMeasures.Count
 		' Header rows and columns come first in the grid, so these counts are also the indexes
 		' of the first data row and the first data column. The header loops below run from 0
 		' to these values minus one.

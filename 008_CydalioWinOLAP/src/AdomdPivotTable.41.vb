@@ -45,11 +45,11 @@ Partial Public Class AdomdPivotTable
         '
         'check for measures
         '
-        If Me.Measures Is Nothing Then Return GraphData
+        If Me.PivotMeasures Is Nothing Then Return GraphData
         ' These exits return GraphData before any caption is set.
-        If Me.Measures.Count <= 0 Then Return GraphData
+        If Me.PivotMeasures.Count <= 0 Then Return GraphData
 
-        MeasureCount = Me.Measures.Count
+        MeasureCount = Me.PivotMeasures.Count
         ' Header rows and columns come before the data. Rows 0 to FirstRow - 1 hold column
         ' headers, and columns 0 to FirstColumn - 1 hold row headers.
         FirstRow = Me.HeaderRowCount

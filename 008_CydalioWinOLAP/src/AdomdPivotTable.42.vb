@@ -45,15 +45,15 @@ Partial Public Class AdomdPivotTable
             Return MyPivotGraphData
         End If
 
-        If Me.Measures Is Nothing Then
+        If Me.PivotMeasures Is Nothing Then
             Return MyPivotGraphData
         End If
 
-        If Me.Measures.Count <= 0 Then
+        If Me.PivotMeasures.Count <= 0 Then
             Return MyPivotGraphData
         End If
 
-        MeasureCount = Me.Measures.Count
+        MeasureCount = Me.PivotMeasures.Count
         FirstDataRow = Me.HeaderRowCount
         FirstDataCol = Me.HeaderColumnCount
         SeriesCount = 0

@@ -52,18 +52,18 @@ Partial Public Class AdomdPivotTable
 
         If MyPrimaryMeasures Is Nothing Then Return pivGraphData
         If MyPrimaryMeasures.Count <= 0 Then Return pivGraphData
-        If Me.Measures Is Nothing Then Return pivGraphData
-        If Me.Measures.Count <= 0 Then Return pivGraphData
+        If Me.PivotMeasures Is Nothing Then Return pivGraphData
+        If Me.PivotMeasures.Count <= 0 Then Return pivGraphData
         ' With a single measure in the pivot, the requested lists are ignored and that measure
         ' alone is charted.
-        If Me.Measures.Count = 1 Then Return GetGraphDataForPivotTable(Me.Measures(0))
+        If Me.PivotMeasures.Count = 1 Then Return GetGraphDataForPivotTable(Me.PivotMeasures(0))
 
         Try
             cnt = 0
             ' Counts how many requested primary measures exist in the pivot; the inner Exit For
             ' makes each one count at most once.
             For Each pivMeas In MyPrimaryMeasures
-                For Each pivMeas1 In Me.Measures
+                For Each pivMeas1 In Me.PivotMeasures
                     If pivMeas.UniqueName = pivMeas1.UniqueName Then
                         cnt += 1
                         Exit For
@@ -74,7 +74,7 @@ Partial Public Class AdomdPivotTable
             ' If even one primary measure is absent from the pivot, the chart falls back to the
             ' first pivot measure instead of a partial set.
             If cnt <> MyPrimaryMeasures.Count Then
-                Return GetGraphDataForPivotTable(Me.Measures(0))
+                Return GetGraphDataForPivotTable(Me.PivotMeasures(0))
             End If
 
             ' Exactly one primary and one secondary measure use the dedicated two-measure overload
@@ -100,7 +100,7 @@ Partial Public Class AdomdPivotTable
 
                     'Creation des Measures
                     For Each pivMeas1 In MyPrimaryMeasures
-                        For Each pivMeas In Me.Measures
+                        For Each pivMeas In Me.PivotMeasures
                             If pivMeas1.UniqueName = pivMeas.UniqueName Then
                                 rngMeasures.Add(New RangeMeasure(pivMeas))
                             End If
@@ -124,17 +124,17 @@ Partial Public Class AdomdPivotTable
                                     Dim rngMeasure As RangeMeasure = Nothing
 
                                     'Find Measure
-                                    If Me.Measures.Count > 1 Then
+                                    If Me.PivotMeasures.Count > 1 Then
                                         ' The measure comes from the member on the measures level;
                                         ' if several match, the last one wins.
                                         For Each mbr As Member In tp1.Members
                                             ignr = (mbr.LevelName = "[Measures].[MeasuresLevel]")
                                             If ignr Then
-                                                pivMeasure = Me.Measures.Find(mbr.UniqueName)
+                                                pivMeasure = Me.PivotMeasures.Find(mbr.UniqueName)
                                             End If
                                         Next
                                     Else
-                                        pivMeasure = Me.Measures(0)
+                                        pivMeasure = Me.PivotMeasures(0)
                                     End If
 
                                     If Not pivMeasure Is Nothing Then
@@ -193,15 +193,15 @@ Partial Public Class AdomdPivotTable
                                     Dim rngMeasure As RangeMeasure = Nothing
 
                                     'Find Measure
-                                    If Me.Measures.Count > 1 Then
+                                    If Me.PivotMeasures.Count > 1 Then
                                         For Each mbr As Member In tp0.Members
                                             ignr = (mbr.LevelName = "[Measures].[MeasuresLevel]")
                                             If ignr Then
-                                                pivMeasure = Me.Measures.Find(mbr.UniqueName)
+                                                pivMeasure = Me.PivotMeasures.Find(mbr.UniqueName)
                                             End If
                                         Next
                                     Else
-                                        pivMeasure = Me.Measures(0)
+                                        pivMeasure = Me.PivotMeasures(0)
                                     End If
 
                                     If Not pivMeasure Is Nothing Then
@@ -310,7 +310,7 @@ Partial Public Class AdomdPivotTable
             Try
                 cnt = 0
                 For Each pivMeas In MySecondaryMeasures
-                    For Each pivMeas1 In Me.Measures
+                    For Each pivMeas1 In Me.PivotMeasures
                         If pivMeas.UniqueName = pivMeas1.UniqueName Then
                             cnt += 1
                             Exit For
@@ -337,7 +337,7 @@ Partial Public Class AdomdPivotTable
 
                         'Creation des Measures
                         For Each pivMeas1 In MySecondaryMeasures
-                            For Each pivMeas In Me.Measures
+                            For Each pivMeas In Me.PivotMeasures
                                 If pivMeas1.UniqueName = pivMeas.UniqueName Then
                                     rngMeasures.Add(New RangeMeasure(pivMeas))
                                 End If
@@ -360,15 +360,15 @@ Partial Public Class AdomdPivotTable
                                         Dim rngMeasure As RangeMeasure = Nothing
 
                                         'Find Measure
-                                        If Me.Measures.Count > 1 Then
+                                        If Me.PivotMeasures.Count > 1 Then
                                             For Each mbr As Member In tp1.Members
                                                 ignr = (mbr.LevelName = "[Measures].[MeasuresLevel]")
                                                 If ignr Then
-                                                    pivMeasure = Me.Measures.Find(mbr.UniqueName)
+                                                    pivMeasure = Me.PivotMeasures.Find(mbr.UniqueName)
                                                 End If
                                             Next
                                         Else
-                                            pivMeasure = Me.Measures(0)
+                                            pivMeasure = Me.PivotMeasures(0)
                                         End If
 
                                         If Not pivMeasure Is Nothing Then
@@ -416,15 +416,15 @@ Partial Public Class AdomdPivotTable
                                         Dim rngMeasure As RangeMeasure = Nothing
 
                                         'Find Measure
-                                        If Me.Measures.Count > 1 Then
+                                        If Me.PivotMeasures.Count > 1 Then
                                             For Each mbr As Member In tp0.Members
                                                 ignr = (mbr.LevelName = "[Measures].[MeasuresLevel]")
                                                 If ignr Then
-                                                    pivMeasure = Me.Measures.Find(mbr.UniqueName)
+                                                    pivMeasure = Me.PivotMeasures.Find(mbr.UniqueName)
                                                 End If
                                             Next
                                         Else
-                                            pivMeasure = Me.Measures(0)
+                                            pivMeasure = Me.PivotMeasures(0)
                                         End If
 
                                         If Not pivMeasure Is Nothing Then

@@ -41,7 +41,7 @@ Partial Public Class AdomdPivotTable
 
             ' Measures are rebuilt from the axes, the slicer and the default-measure fallback
             ' below. Clearing first lets those steps test Measures.Count.
-            Call Me.Measures.Clear()
+            Call Me.PivotMeasures.Clear()
 
             ' Defaults for a cell set without a column axis: one column, zero depth, measures
             ' removable from both axes.
@@ -207,12 +207,12 @@ Partial Public Class AdomdPivotTable
                                 vPivotMeasure = Nothing
                                 ' Measures are kept unique by unique name, so a measure repeated
                                 ' across positions is added once.
-                                If Me.Measures.Count > 0 Then vPivotMeasure = Me.Measures.ItemByUniqueName(mbr.UniqueName)
+                                If Me.PivotMeasures.Count > 0 Then vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
                                     vPivotMeasure.UniqueName = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
-                                    Me.Measures.Add(vPivotMeasure)
+                                    Me.PivotMeasures.Add(vPivotMeasure)
                                 End If
                             End If
                         Next
@@ -223,7 +223,7 @@ Partial Public Class AdomdPivotTable
                 ' Measures found on columns pin the measures location to the column axis and lock
                 ' removal from both axes. vSlicerAdded then stops the row axis and the slicer from
                 ' collecting measures a second time.
-                If Me.Measures.Count > 0 AndAlso Me.PivotAxes.Count > 0 Then
+                If Me.PivotMeasures.Count > 0 AndAlso Me.PivotAxes.Count > 0 Then
 
                     Me.PivotAxes(0).MeasuresLocation = True
 
@@ -373,12 +373,12 @@ Partial Public Class AdomdPivotTable
                             ' Row measures are collected only when the column axis held none.
                             If vPivotLevel.IsMeasuresLevel AndAlso vSlicerAdded = False Then
                                 vPivotMeasure = Nothing
-                                If Me.Measures.Count > 0 Then vPivotMeasure = Me.Measures.ItemByUniqueName(mbr.UniqueName)
+                                If Me.PivotMeasures.Count > 0 Then vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
                                     vPivotMeasure.UniqueName = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
-                                    Me.Measures.Add(vPivotMeasure)
+                                    Me.PivotMeasures.Add(vPivotMeasure)
                                 End If
                             End If
                         Next
@@ -387,7 +387,7 @@ Partial Public Class AdomdPivotTable
 
                 ' As for columns: measures on rows take the measures location unless the column
                 ' axis already has it.
-                If Me.Measures.Count > 0 AndAlso vSlicerAdded = False AndAlso Me.PivotAxes.Count > 0 Then
+                If Me.PivotMeasures.Count > 0 AndAlso vSlicerAdded = False AndAlso Me.PivotAxes.Count > 0 Then
 
                     Me.PivotAxes(1).MeasuresLocation = True
                     Me.AllowRemoveMeasuresFromColAxis = False
@@ -461,14 +461,14 @@ Partial Public Class AdomdPivotTable
                             ' measures.
                             If vLevel.IsMeasuresLevel AndAlso vSlicerAdded = False Then
                                 vPivotMeasure = Nothing
-                                If Me.Measures.Count > 0 Then
-                                    vPivotMeasure = Me.Measures.ItemByUniqueName(mbr.UniqueName)
+                                If Me.PivotMeasures.Count > 0 Then
+                                    vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 End If
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
                                     vPivotMeasure.UniqueName = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
-                                    Me.Measures.Add(vPivotMeasure)
+                                    Me.PivotMeasures.Add(vPivotMeasure)
                                     ' When the refresh filter is itself this measure, it may be
                                     ' removed from rows but not from columns.
                                     If Not String.IsNullOrEmpty(mvarRefreshCellsetFilter) AndAlso mvarRefreshCellsetFilter.Equals(mbr.UniqueName) Then
@@ -497,25 +497,25 @@ Partial Public Class AdomdPivotTable
 
             ' With no measure on any axis or in the slicer, the cube's default measure is used, if
             ' the cube has one. The grid then still has a measure to show.
-            If Me.Measures.Count = 0 Then
+            If Me.PivotMeasures.Count = 0 Then
                 If Me.Cube.DefaultMeasure Is Nothing = False Then
                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
                     With Me.Cube.DefaultMeasure
                         vPivotMeasure.UniqueName = .UniqueName
                         vPivotMeasure.Caption = .Caption
                     End With
-                    Me.Measures.Add(vPivotMeasure)
+                    Me.PivotMeasures.Add(vPivotMeasure)
                 End If
             End If
 
             Dim vCubeMeasures As Connectors.Olap.Measures
             ' Format strings come from the cube measure of the same unique name. An empty or
             ' missing cube format leaves the pivot measure's own format unchanged.
-            If Me.Measures.Count > 0 Then
+            If Me.PivotMeasures.Count > 0 Then
                 vCubeMeasures = Me.Cube.Measures
                 If MyRebuild Then
                     If vCubeMeasures Is Nothing = False AndAlso vCubeMeasures.Count > 0 Then
-                        For Each vPivotMeasure In Me.Measures
+                        For Each vPivotMeasure In Me.PivotMeasures
                             vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.UniqueName), Connectors.Olap.Measure)
                             If vMeasure Is Nothing = False AndAlso Not String.IsNullOrEmpty(vMeasure.FormatString) Then
                                 vPivotMeasure.FormatString = vMeasure.FormatString
@@ -524,7 +524,7 @@ Partial Public Class AdomdPivotTable
                     End If
                 Else
                     If vCubeMeasures Is Nothing = False AndAlso vCubeMeasures.Count > 0 Then
-                        For Each vPivotMeasure In Me.Measures
+                        For Each vPivotMeasure In Me.PivotMeasures
                             vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.UniqueName), Connectors.Olap.Measure)
                             If vMeasure Is Nothing = False AndAlso Not String.IsNullOrEmpty(vMeasure.FormatString) Then
                                 vPivotMeasure.FormatString = vMeasure.FormatString
@@ -536,7 +536,7 @@ Partial Public Class AdomdPivotTable
                 ' When the cube reports measures in columns, every pivot measure is parented to
                 ' the cube.
                 If Me.Cube.MeasuresInColumns Then
-                    For Each vPivotMeasure In Me.Measures
+                    For Each vPivotMeasure In Me.PivotMeasures
                         vPivotMeasure.Parent = Me.Cube
                     Next
                 End If

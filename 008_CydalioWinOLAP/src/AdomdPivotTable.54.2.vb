@@ -178,8 +178,8 @@ Partial Public Class AdomdPivotTable
                 Next
             End If
 
-            If Me.Measures IsNot Nothing AndAlso Me.Measures.Count > 0 Then
-                For Each measure As PivotMeasure In Me.Measures
+            If Me.PivotMeasures IsNot Nothing AndAlso Me.PivotMeasures.Count > 0 Then
+                For Each measure As PivotMeasure In Me.PivotMeasures
                     .WriteStartElement("Field")
                     ' ToValidName(measure.Caption) must produce the same text here and in the
                     ' cell expressions. Otherwise Fields!x.Value refers to no field.
@@ -251,8 +251,8 @@ Partial Public Class AdomdPivotTable
             ' cells. Otherwise it gives 1 column and 3 rows of one cell each.
             .WriteStartElement("MatrixColumns")
             If Me.AxisIndex = PivotAxisIndex.RowAxis Then
-                If Me.Measures IsNot Nothing AndAlso Me.Measures.Count > 0 Then
-                    For Each measure As PivotMeasure In Me.Measures
+                If Me.PivotMeasures IsNot Nothing AndAlso Me.PivotMeasures.Count > 0 Then
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         .WriteStartElement("MatrixColumn")
                         .WriteElementString("Width", "3cm")
                         .WriteEndElement()
@@ -291,7 +291,7 @@ Partial Public Class AdomdPivotTable
                     End If
 
                     .WriteStartElement("MatrixCells")
-                    For Each measure As PivotMeasure In Me.Measures
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         .WriteStartElement("MatrixCell")
                         .WriteStartElement("ReportItems")
                         .WriteStartElement("Textbox")
@@ -370,7 +370,7 @@ Partial Public Class AdomdPivotTable
                     ' Each measure stacked as a row gets its own MatrixRow with a single cell.
                     ' These cells always use DataStyle; per-measure styles apply only when
                     ' measures are laid out as columns.
-                    For Each measure As PivotMeasure In Me.Measures
+                    For Each measure As PivotMeasure In Me.PivotMeasures
                         .WriteStartElement("MatrixRow")
                         If rowFieldNames.Count > 0 Then
                             If dataStyle.Font.Size <> columnHeaderStyle.Font.Size Then
@@ -524,7 +524,7 @@ Partial Public Class AdomdPivotTable
                 .WriteStartElement("ColumnGrouping")
                 .WriteElementString("Height", GetHeightInPoints(rowHeaderStyle.Font))
                 .WriteStartElement("StaticColumns")
-                For Each measure As PivotMeasure In Me.Measures
+                For Each measure As PivotMeasure In Me.PivotMeasures
                     .WriteStartElement("StaticColumn")
                     .WriteStartElement("ReportItems")
                     .WriteStartElement("Textbox")
@@ -655,7 +655,7 @@ Partial Public Class AdomdPivotTable
                 ' lengths are.
                 .WriteElementString("Width", "6cm")
                 .WriteStartElement("StaticRows")
-                For Each measure As PivotMeasure In Me.Measures
+                For Each measure As PivotMeasure In Me.PivotMeasures
                     .WriteStartElement("StaticRow")
                     .WriteStartElement("ReportItems")
                     .WriteStartElement("Textbox")

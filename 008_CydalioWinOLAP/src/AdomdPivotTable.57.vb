@@ -42,7 +42,7 @@ Partial Public Class AdomdPivotTable
         Select Case CInt(Me.SparklineMode)
             Case -2, -1, 0
                 If MyPosition = SparklinePosition.Left OrElse MyPosition = SparklinePosition.Right Then
-                    For Each myMeasure As PivotMeasure In Me.Measures
+                    For Each myMeasure As PivotMeasure In Me.PivotMeasures
                         If myMeasure.Visible Then
                             rm.Add(New RangeMeasure(myMeasure))
                         End If
@@ -59,7 +59,7 @@ Partial Public Class AdomdPivotTable
                         If Me.Rows(snapShotRowIndex).UserData IsNot Nothing Then Continue For
                         If snapShotRowIndex <> MyMouseRow Then Continue For
 
-                        For Each myMeasure As PivotMeasure In Me.Measures
+                        For Each myMeasure As PivotMeasure In Me.PivotMeasures
                             If Not myMeasure.Visible Then Continue For
 
                             ' A first pass counts cached values for this measure across the
@@ -244,7 +244,7 @@ Partial Public Class AdomdPivotTable
                 ' In mode 1, Header/Footer uses every visible measure, read down the hovered
                 ' column.
                 If MyPosition = SparklinePosition.Header OrElse MyPosition = SparklinePosition.Footer Then
-                    For Each myMeasure As PivotMeasure In Me.Measures
+                    For Each myMeasure As PivotMeasure In Me.PivotMeasures
                         If myMeasure.Visible Then
                             rm.Add(New RangeMeasure(myMeasure))
                         End If
@@ -256,7 +256,7 @@ Partial Public Class AdomdPivotTable
                         If Me.Cols(snapShotColIndex).UserData IsNot Nothing Then Continue For
                         If snapShotColIndex <> MyMouseCol Then Continue For
 
-                        For Each myMeasure As PivotMeasure In Me.Measures
+                        For Each myMeasure As PivotMeasure In Me.PivotMeasures
                             If Not myMeasure.Visible Then Continue For
 
                             Dim valueCount As Integer = 0

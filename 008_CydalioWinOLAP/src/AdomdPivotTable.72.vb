@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
         End If
         Dim mvarPivotQuery As PivotQuery = CType(MySource, PivotQuery)
         Try
-            If (Me.UsageMode = QueryUsageMode.Create) Then
+            If (Me.QueryUsageMode = QueryUsageMode.Create) Then
                 'This is to assure that the prototype query's binding source
                 'matches to the only OLAP source bound to the table; otherwise,
                 'currect bound source will be assigned to the prototype query
@@ -50,7 +50,7 @@ Partial Public Class AdomdPivotTable
             IncludeMeasures(mvarPivotQuery)
             IncludeFlatTableColumns(mvarPivotQuery)
             '>The method below may raise an exception if PddcStr is malformed.
-            If (Me.UsageMode = QueryUsageMode.Open) AndAlso
+            If (Me.QueryUsageMode = QueryUsageMode.Open) AndAlso
                 (Me.CubricSource IsNot Nothing) Then
                 ' This inner Try keeps a malformed layout string from stopping the Save call
                 ' that follows.

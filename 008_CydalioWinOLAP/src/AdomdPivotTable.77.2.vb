@@ -46,7 +46,7 @@ Partial Public Class AdomdPivotTable
                         'Add a sum column per measure at the end
                         sumStyle = Me.GetStyle(PivotTableStyles.SumColumnLast)
                         headerStyle = Me.GetStyle(PivotTableStyles.ColumnHeader)
-                        For Each measure In Me.Measures
+                        For Each measure In Me.PivotMeasures
                             If measure.ShowSum Then
                                 ' A measure with zero width gets no sum column.
                                 If measure.Width <> 0 Then
@@ -126,7 +126,7 @@ Partial Public Class AdomdPivotTable
                         ' with two summed measures gives columns 3 and 4, in measure order.
                         sumStyle = Me.GetStyle(PivotTableStyles.SumColumnFirst)
                         headerStyle = Me.GetStyle(PivotTableStyles.ColumnHeader)
-                        For Each measure In Me.Measures
+                        For Each measure In Me.PivotMeasures
                             If measure.ShowSum Then
                                 If measure.Width <> 0 Then
                                     ' Offset grows only for measures that get a column, so no
@@ -343,7 +343,7 @@ Partial Public Class AdomdPivotTable
                         'Add a sum row per measure at the end
                         sumStyle = Me.GetStyle(PivotTableStyles.SumRowLast)
                         headerStyle = Me.GetStyle(PivotTableStyles.RowHeader)
-                        For Each measure In Me.Measures
+                        For Each measure In Me.PivotMeasures
                             ' Unlike the column layout, there is no width check: every measure
                             ' with ShowSum gets a row.
                             If measure.ShowSum Then
@@ -400,7 +400,7 @@ Partial Public Class AdomdPivotTable
                         ' As in SumsLeft, offset -1 puts the first sum row exactly at dataRow.
                         sumStyle = Me.GetStyle(PivotTableStyles.SumRowFirst)
                         headerStyle = Me.GetStyle(PivotTableStyles.RowHeader)
-                        For Each measure In Me.Measures
+                        For Each measure In Me.PivotMeasures
                             If measure.ShowSum Then
                                 offset += 1
                                 ' For example, dataRow 2 with three summed measures gives rows

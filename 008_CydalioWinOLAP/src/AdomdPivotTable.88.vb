@@ -113,7 +113,7 @@ Partial Public Class AdomdPivotTable
             ' The new member keeps the source measure's display format. FormatString wins over
             ' Format when both are set, and the format stays empty when the measure is not
             ' found.
-            CurrMeasure = DirectCast(Me.Measures.Item(MeasureName), PivotMeasure)
+            CurrMeasure = DirectCast(Me.PivotMeasures.Item(MeasureName), PivotMeasure)
             If CurrMeasure IsNot Nothing AndAlso CurrMeasure.Format <> "" Then
                 If Not String.IsNullOrEmpty(CurrMeasure.Format) Then
                     MeasureFormat = CurrMeasure.Format

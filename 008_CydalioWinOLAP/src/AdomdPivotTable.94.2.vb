@@ -44,7 +44,7 @@ Partial Public Class AdomdPivotTable
 						Dim LabelsStyle As CellStyle = CType(Me.GetPivotStyle(PivotTableStyles.ColumnLabels), CellStyle)
 
 						Dim Measure As PivotMeasure
-						For Each Measure In Me.Measures
+						For Each Measure In Me.PivotMeasures
 							If Measure.Visible Then
 								' Measures with a Weight of zero get no column here.
 								If Measure.Weight <> 0 Then
@@ -184,7 +184,7 @@ Partial Public Class AdomdPivotTable
 						Dim LabelsStyle As CellStyle = CType(Me.GetPivotStyle(PivotTableStyles.ColumnLabels), CellStyle)
 
 						Dim Measure As PivotMeasure
-						For Each Measure In Me.Measures
+						For Each Measure In Me.PivotMeasures
 							If Measure.Visible Then
 								' Measures with a Weight of zero are skipped before ColIdx
 								' advances, so no gap is left between the inserted columns.
@@ -193,7 +193,7 @@ Partial Public Class AdomdPivotTable
 								ColIdx += 1
 								' ColIdx makes each measure's column land directly after the
 								' previous one, at ColStart, then ColStart + 1, and so on. The
-								' columns therefore keep the order of Me.Measures.
+								' columns therefore keep the order of Me.PivotMeasures.
 								Dim MyCol As Column = Me.Cols.Insert(ColStart + ColIdx)
 								' ColStart + ColIdx is the index the column was just inserted
 								' at, which is the same as MyCol.Index.
@@ -533,11 +533,11 @@ Partial Public Class AdomdPivotTable
 						Dim LabelsStyle As CellStyle = CType(Me.GetPivotStyle(PivotTableStyles.RowLabels), CellStyle)
 
 						Dim Measure As PivotMeasure
-						For Each Measure In Me.Measures
+						For Each Measure In Me.PivotMeasures
 							' Only Visible is checked in this mode. Weight is not.
 							If Measure.Visible Then
 								' Each visible measure gets its own appended row, in the order
-								' of Me.Measures.
+								' of Me.PivotMeasures.
 								Dim MyRow As Row = Me.Rows.Add()
 								Dim RowInfo As New CalculatedRowCol(MyRow.Index, PivotShowMode.StdDevLastRow)
 
@@ -632,7 +632,7 @@ Partial Public Class AdomdPivotTable
 						Dim LabelsStyle As CellStyle = CType(Me.GetPivotStyle(PivotTableStyles.RowLabels), CellStyle)
 
 						Dim Measure As PivotMeasure
-						For Each Measure In Me.Measures
+						For Each Measure In Me.PivotMeasures
 							If Measure.Visible Then
 								RowIdx += 1
 								' RowIdx places each measure's row directly below the previous

@@ -52,7 +52,7 @@ Partial Public Class AdomdPivotTable
                     myFirstTempCellStyle = Me.GetCellStyle(PivotTableStyles.ColumnHeader)
 
                     ' One average column per measure, appended after the data
-                    For Each myM In Me.Measures
+                    For Each myM In Me.PivotMeasures
                         ' Hidden measures and measures of zero width get no average column.
                         If Not myM.Visible Then Continue For
                         If myM.Width = 0 Then Continue For
@@ -175,7 +175,7 @@ Partial Public Class AdomdPivotTable
                     myXCellStyle = Me.GetCellStyle(PivotTableStyles.ColumnHeader)
 
                     ' One average column per measure, inserted before the data
-                    For Each myM In Me.Measures
+                    For Each myM In Me.PivotMeasures
                         If Not myM.Visible Then Continue For
                         If myM.Width = 0 Then Continue For
 
@@ -469,7 +469,7 @@ Partial Public Class AdomdPivotTable
                     myFirstTempCellStyle = Me.GetCellStyle(PivotTableStyles.RowHeader)
 
                     ' One average row per measure, appended after the data
-                    For Each myM In Me.Measures
+                    For Each myM In Me.PivotMeasures
                         ' Only hidden measures are skipped here; Width is not checked.
                         If Not myM.Visible Then Continue For
 
@@ -563,7 +563,7 @@ Partial Public Class AdomdPivotTable
                     myFirstTempCellStyle = Me.GetCellStyle(PivotTableStyles.RowHeader)
 
                     ' One average row per measure, inserted before the data
-                    For Each myM In Me.Measures
+                    For Each myM In Me.PivotMeasures
                         If Not myM.Visible Then Continue For
 
                         iAddRow += 1

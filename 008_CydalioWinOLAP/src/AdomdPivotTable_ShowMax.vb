@@ -35,7 +35,7 @@ Partial Public Class AdomdPivotTable
                     Dim MaxStyle As CellStyle = Me.GetStyle(PivotTableStyles.MaxLastColumn)
                     Dim HeaderStyle As CellStyle = Me.GetStyle(PivotTableStyles.ColumnHeader)
 
-                    For Each oMeasure As PivotMeasure In Me.Measures
+                    For Each oMeasure As PivotMeasure In Me.PivotMeasures
                         ' Hidden measures and measures with zero width get no Max column.
                         If oMeasure.Visible AndAlso oMeasure.Width <> 0 Then
                             Dim oCol As Column = Me.Cols.Add()
@@ -167,7 +167,7 @@ Partial Public Class AdomdPivotTable
                     Dim MaxStyle As CellStyle = Me.GetStyle(PivotTableStyles.MaxFirstColumn)
                     Dim HeaderStyle As CellStyle = Me.GetStyle(PivotTableStyles.ColumnHeader)
 
-                    For Each oMeasure As PivotMeasure In Me.Measures
+                    For Each oMeasure As PivotMeasure In Me.PivotMeasures
                         If oMeasure.Visible AndAlso oMeasure.Width <> 0 Then
                             nInserted += 1
                             ' Inserting pushes every existing column at or after this index one
@@ -445,7 +445,7 @@ Partial Public Class AdomdPivotTable
                     Dim MaxStyle As CellStyle = Me.GetStyle(PivotTableStyles.MaxLastRow)
                     Dim HeaderStyle As CellStyle = Me.GetStyle(PivotTableStyles.RowHeader)
 
-                    For Each oMeasure As PivotMeasure In Me.Measures
+                    For Each oMeasure As PivotMeasure In Me.PivotMeasures
                         ' On this axis only Visible is checked, not Width.
                         If oMeasure.Visible Then
                             ' Each visible measure appends its own Max row, in measure order.
@@ -559,7 +559,7 @@ Partial Public Class AdomdPivotTable
                     ' data rows.
                     Dim nInserted As Integer = -1
 
-                    For Each oMeasure As PivotMeasure In Me.Measures
+                    For Each oMeasure As PivotMeasure In Me.PivotMeasures
                         If oMeasure.Visible Then
                             nInserted += 1
                             Dim oRow As Row = Me.Rows.Insert(nRowStart + nInserted)
