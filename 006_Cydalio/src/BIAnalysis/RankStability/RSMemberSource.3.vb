@@ -45,7 +45,7 @@ Partial Public Class RSMemberSource
         Try
             ' With no periods the chart stays empty: the series were cleared above and nothing new
             ' is added.
-            If CType(MyMSMember.TimeMembers, List(Of IRSTimeMember)).Count <= 0 Then
+            If CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember)).Count <= 0 Then
                 Exit Try
             End If
 
@@ -55,7 +55,7 @@ Partial Public Class RSMemberSource
                 ' its own Y axis.
                 MyStickSeries = .ChartGroups(0).ChartData.SeriesList.AddNewSeries()
 
-                MaxCount = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember)).Count
+                MaxCount = CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember)).Count
                 ' All four arrays hold one slot per period, indexed 0 to Count - 1.
                 ReDim StickX(MaxCount - 1)
                 ReDim StickY(MaxCount - 1)
@@ -85,19 +85,19 @@ Partial Public Class RSMemberSource
                 For k = 0 To MaxCount - 1
                     LineY(k) = 0
                 Next
-                For i = 0 To CType(MyMSMember.TimeMembers, List(Of IRSTimeMember)).Count - 1
+                For i = 0 To CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember)).Count - 1
                     ' ValueCount starts at 0 and goes up once per member, so it always equals i
                     ' here.
-                    StickY(ValueCount) = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(i).ActualValue
+                    StickY(ValueCount) = CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(i).ActualValue
                     MinStickMeasure = System.Math.Min(MinStickMeasure, StickY(ValueCount))
                     MaxStickMeasure = System.Math.Max(MaxStickMeasure, StickY(ValueCount))
-                    LineY(ValueCount) = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(i).TrendValue
+                    LineY(ValueCount) = CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(i).TrendValue
                     MinMeasure = System.Math.Min(MinStickMeasure, LineY(ValueCount))
                     MaxMeasure = System.Math.Max(MaxStickMeasure, LineY(ValueCount))
                     ValueCount = ValueCount + 1
                     ' Names are collected in the same order as the values so label i matches bar
                     ' i.
-                    ValueList.Add(CStr(CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(i).MemberName))
+                    ValueList.Add(CStr(CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(i).MemberName))
                 Next
                 ' The series read the arrays only once all the periods are filled in.
                 MyStickSeries.X.CopyDataIn(StickX)
@@ -243,7 +243,7 @@ Partial Public Class RSMemberSource
 
             ' The grid is rebuilt from nothing each time, and with no periods it is left empty.
             Me.RSCurrentMemberGrid.Clear()
-            If CType(MyMSMember.TimeMembers, List(Of IRSTimeMember)).Count <= 0 Then
+            If CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember)).Count <= 0 Then
                 Exit Sub
             End If
 
@@ -279,7 +279,7 @@ Partial Public Class RSMemberSource
                 End If
                 ' There are two header rows plus one row per period. For example, 5 periods give 7
                 ' rows. Column 0 holds names, column 1 actual values and column 2 trend values.
-                .Rows.Count = CType(MyMSMember.TimeMembers, List(Of IRSTimeMember)).Count + 2
+                .Rows.Count = CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember)).Count + 2
                 .Cols.Count = 3
                 .Rows.Fixed = 2
                 .Cols.Fixed = 1
@@ -316,16 +316,16 @@ Partial Public Class RSMemberSource
                     For Col = 0 To .Cols.Count - 1
                         Select Case Col
                             Case 0
-                                .SetData(Index, Col, CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(MemberIndex).MemberName)
+                                .SetData(Index, Col, CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(MemberIndex).MemberName)
                                 .SetCellStyle(Index, Col, ColumnHeaderStyle)
                             Case 1
                                 ' Values get four decimals, a leading zero, a minus sign rather
                                 ' than parentheses, and digit grouping. For example, 1234.5 shows
                                 ' as "1,234.5000".
-                                .SetData(Index, Col, FormatNumber(CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(MemberIndex).ActualValue, 4, TriState.True, TriState.False, TriState.True))
+                                .SetData(Index, Col, FormatNumber(CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(MemberIndex).ActualValue, 4, TriState.True, TriState.False, TriState.True))
                                 .SetCellStyle(Index, Col, DataStyle)
                             Case 2
-                                .SetData(Index, Col, FormatNumber(CType(MyMSMember.TimeMembers, List(Of IRSTimeMember))(MemberIndex).TrendValue, 4, TriState.True, TriState.False, TriState.True))
+                                .SetData(Index, Col, FormatNumber(CType(MyMSMember.RSTimeMembers, List(Of IRSTimeMember))(MemberIndex).TrendValue, 4, TriState.True, TriState.False, TriState.True))
                                 .SetCellStyle(Index, Col, DataStyle)
                         End Select
                     Next

@@ -57,14 +57,14 @@ Namespace BIAnalysis.RankStability
 
             Try
                 'Define the properties of Rank Trend Chart
-                tempvalue = (MyMSMember.MyTimeList.Count <= 0)
+                tempvalue = (MyMSMember.RSTimeMembers.Count <= 0)
 
                 If Not tempvalue Then
                     MyChart = RankTrendChart
                     MyChart.ChartGroups.Group0.ChartType = Chart2DTypeEnum.Bar
                     ct3 = MyChart.ChartGroups(0).ChartData.SeriesList.AddNewSeries()
 
-                    noElements = MyMSMember.MyTimeList.Count
+                    noElements = MyMSMember.RSTimeMembers.Count
                     ReDim RankX(noElements - 1)
                     ReDim RankY(noElements - 1)
                     ReDim TrendX(noElements - 1)
@@ -96,18 +96,18 @@ Namespace BIAnalysis.RankStability
                     ' j is never set before this loop, so it starts at 0 and advances with i, and
                     ' always equals i. RankY, TrendY and MyPeriod therefore stay in the same order
                     ' as MyTimeList.
-                    For i = 0 To MyMSMember.MyTimeList.Count - 1
-                        RankY(j) = MyMSMember.MyTimeList(i).RelativeRank
+                    For i = 0 To MyMSMember.RSTimeMembers.Count - 1
+                        RankY(j) = MyMSMember.RSTimeMembers(i).RelativeRank
                         MinRank = System.Math.Min(MinRank, RankY(j))
                         MaxRank = System.Math.Max(MaxRank, RankY(j))
                         ' CInt rounds a fractional trend to the nearest whole number, with halves
                         ' going to the even one (2.5 gives 2). The chart can therefore differ from
                         ' the grid, which formats the raw RankTrend.
-                        TrendY(j) = CInt(MyMSMember.MyTimeList(i).RankTrend)
+                        TrendY(j) = CInt(MyMSMember.RSTimeMembers(i).RankTrend)
                         MinTrend = System.Math.Min(MinTrend, TrendY(j))
                         MaxTrend = System.Math.Max(MaxTrend, TrendY(j))
                         j += 1
-                        MyPeriod.Add(MyMSMember.MyTimeList(i).TimeValue)
+                        MyPeriod.Add(MyMSMember.RSTimeMembers(i).TimeValue)
                     Next
 
                     ct3.X.CopyDataIn(RankX)
@@ -273,7 +273,7 @@ Namespace BIAnalysis.RankStability
             ' stop the grid from being filled.
             Try
                 'Define the Doc of Rank Trend Datagrid
-                res = MyMSMember.MyTimeList.Count <= 0
+                res = MyMSMember.RSTimeMembers.Count <= 0
                 ' With no periods the grid is left untouched and keeps whatever rows it showed
                 ' before.
                 If res Then
@@ -322,7 +322,7 @@ Namespace BIAnalysis.RankStability
 
                 ' There are two fixed header rows plus one row per period. The columns are period,
                 ' relative rank and rank trend.
-                MyRankTrendDataGrid.Rows.Count = MyMSMember.MyTimeList.Count + 2
+                MyRankTrendDataGrid.Rows.Count = MyMSMember.RSTimeMembers.Count + 2
                 MyRankTrendDataGrid.Cols.Count = 3
                 MyRankTrendDataGrid.Rows.Fixed = 2
                 MyRankTrendDataGrid.Cols.Fixed = 1
@@ -359,15 +359,15 @@ Namespace BIAnalysis.RankStability
                     For i2 = 0 To MyRankTrendDataGrid.Cols.Count - 1
                         Select Case i2
                             Case 0
-                                MyRankTrendDataGrid(i1, i2) = MyMSMember.MyTimeList(i3).TimeValue
+                                MyRankTrendDataGrid(i1, i2) = MyMSMember.RSTimeMembers(i3).TimeValue
                                 MyRankTrendDataGrid.SetCellStyle(i1, i2, FixedColumnHeaderStyle)
                             Case 1
                                 ' Zero decimals with a leading digit, a minus sign rather than
                                 ' parentheses, and digit grouping: 12345.6 shows as "12,346".
-                                MyRankTrendDataGrid(i1, i2) = FormatNumber(MyMSMember.MyTimeList(i3).RelativeRank, 0, TriState.True, TriState.False, TriState.True)
+                                MyRankTrendDataGrid(i1, i2) = FormatNumber(MyMSMember.RSTimeMembers(i3).RelativeRank, 0, TriState.True, TriState.False, TriState.True)
                                 MyRankTrendDataGrid.SetCellStyle(i1, i2, Style)
                             Case 2
-                                MyRankTrendDataGrid(i1, i2) = FormatNumber(MyMSMember.MyTimeList(i3).RankTrend, 0, TriState.True, TriState.False, TriState.True)
+                                MyRankTrendDataGrid(i1, i2) = FormatNumber(MyMSMember.RSTimeMembers(i3).RankTrend, 0, TriState.True, TriState.False, TriState.True)
                                 MyRankTrendDataGrid.SetCellStyle(i1, i2, Style)
                         End Select
                     Next

@@ -237,7 +237,7 @@ Partial Public Class RankQuadrantGraph
         myCurrentTooltipText = "<tr><td><parm>@PropertyName</parm></td><td><b><parm>@PropertyValue</parm></b></td></tr>"
         myCurrentTooltipText = Replace(myCurrentTooltipText, "@PropertyName", "Average Rank")
         ' CInt rounds half to even, so an average of 2.5 shows as 2 and 3.5 shows as 4.
-        myCurrentTooltipText = Replace(myCurrentTooltipText, "@PropertyValue", CInt(myMember.Average).ToString())
+        myCurrentTooltipText = Replace(myCurrentTooltipText, "@PropertyValue", CInt(myMember.AverageRank).ToString())
         myCurrentToolTipHeader = myCurrentToolTipHeader & myCurrentTooltipText
 
         myCurrentToolTipHeader = myCurrentToolTipHeader & "</table>"
