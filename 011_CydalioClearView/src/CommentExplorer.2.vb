@@ -30,6 +30,7 @@ Partial Public Class CommentExplorer
         Dim MyLoad As Boolean
 
         Me.rtb.Text = ""
+        Me.ItemsRequireInitialisation = False
 
         ' A null Comments value or any load failure is swallowed, leaving the box empty.
         Try
@@ -393,4 +394,8 @@ Partial Public Class CommentExplorer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' True until the explorer has been filled for the current document.
+    ''' </summary>
+    Friend Property ItemsRequireInitialisation As Boolean = True
 End Class

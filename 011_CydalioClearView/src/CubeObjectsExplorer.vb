@@ -266,6 +266,7 @@ Public Class CubeObjectsExplorer
         If MyPivotTable.Cube Is Nothing Then
             Exit Sub
         End If
+        Me.ItemsRequireInitialisation = False
 
         ' Sources are cached per cube, so switching back to a pivot table on the same cube reuses
         ' the same tree control and keeps its expanded state. The PropertyChanged handler is
@@ -359,4 +360,8 @@ Public Class CubeObjectsExplorer
 
 #End Region
 
+    ''' <summary>
+    ''' True until the explorer has been filled for the current document.
+    ''' </summary>
+    Friend Property ItemsRequireInitialisation As Boolean = True
 End Class

@@ -62,9 +62,9 @@ Partial Public Class DockStartPage
 
         Using mDialog As New DialogRename(StartPageExplorer.ParentWindow, mvarSelectedNode.Text, Nothing)
             mDialog.ShowDialog(Me)
-            mBln = mDialog.Confirmed
+            mBln = mDialog.DialogOk
             If mBln = True Then
-                mValue = CStr(mDialog.Value)
+                mValue = CStr(mDialog.NewName)
             End If
         End Using
 

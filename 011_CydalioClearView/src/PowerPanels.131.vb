@@ -207,27 +207,27 @@ Partial Public Class PowerPanels
 #Region "BaseDocument Events"
 
   Friend Function GetParserBuilder() As ParserBuilder
-    Return Me.MainForm.ParserBuilder
+    Return Me.SolutionSource.GetParserBuilder()
   End Function
 
   Friend Function GetPivotData() As PivotData
-    Return Me.MainForm.PivotData
+    Return Me.SolutionSource.GetPivotData()
   End Function
 
   Friend Function GetSQLData() As SQLData
-    Return Me.MainForm.SQLData
+    Return Me.SolutionSource.GetSQLData()
   End Function
 
   Friend Function GetDAXData() As DAXData
-    Return Me.MainForm.DAXData
+    Return Me.SolutionSource.GetDAXData()
   End Function
 
   Friend Function GetRankTrendData() As RSData
-    Return Me.MainForm.RankTrendData
+    Return Me.SolutionSource.GetRankTrendData()
   End Function
 
   Friend Function GetSegmentationData() As SAData
-    Return Me.MainForm.SegmentationData
+    Return Me.SolutionSource.GetSegmentationData()
   End Function
 
 #End Region

@@ -196,9 +196,9 @@ Partial Public Class PowerPanels
                         Next
                     End If
 
-                    If Me.CubeObjectsExplorer IsNot Nothing Then Me.CubeObjectsExplorer.RefreshColors()
-                    If Me.FilterExplorer IsNot Nothing Then Me.FilterExplorer.RefreshColors()
-                    If Me.ConditionalExplorer IsNot Nothing Then Me.ConditionalExplorer.RefreshColors()
+                    If Me.CubeObjectsExplorer IsNot Nothing Then Me.CubeObjectsExplorer.InitialiseColorSchema()
+                    If Me.FilterExplorer IsNot Nothing Then Me.FilterExplorer.AdjustColorSchema(MyValue)
+                    If Me.ConditionalExplorer IsNot Nothing Then Me.ConditionalExplorer.AdjustColorSchema()
 
                     If Me.PivotGraph IsNot Nothing Then
                         Me.PivotGraph.ChartStyle = Cydalio.Win.Charts.ChartStyleDictionnary.GetChartStyle(MyValue)

@@ -322,8 +322,8 @@ Partial Public Class PowerPanels
             fRename.ShowDialog(Me)
             ' The new name is taken only when the dialog's continue button is enabled;
             ' otherwise it stays empty and nothing is renamed.
-            If fRename.ContinueButtonEnabled Then
-                lsNewName = fRename.FullPathName
+            If fRename.DialogOk Then
+                lsNewName = fRename.NewName
             End If
 
         Finally

@@ -216,4 +216,27 @@ Partial Public Class PowerPanels
     Private Sub UpdateProgressStatus()
         Me.SetStatusBarMenus()
     End Sub
+
+    ''' <summary>
+    ''' The ribbon follows the active document: the table, chart and analysis tabs show while
+    ''' their object is current, and the save, print and close commands need a document.
+    ''' PowerPanels.124 holds the ribbon update of another designer's tabs and stays out of the
+    ''' build (README).
+    ''' </summary>
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        If mvarIsStartup Then Return
+        Dim MyHasDocument As Boolean = Me.CurrentDocument IsNot Nothing
+        Dim MyHasTable As Boolean = Me.PivotTable IsNot Nothing
+        Me.RCTTable.Visible = MyHasTable
+        Me.RCTFilters.Visible = MyHasTable
+        Me.RCTSnapshot.Visible = MyHasTable
+        Me.RCTSparkline.Visible = MyHasTable
+        Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
+        Me.RCTAnalysis.Visible = Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
+        Me.RBSave.Enabled = MyHasDocument
+        Me.RBSaveAs.Enabled = MyHasDocument
+        Me.RMPrint.Enabled = MyHasDocument
+        Me.RMSend.Enabled = MyHasDocument
+        Me.RMClose.Enabled = MyHasDocument
+    End Sub
 End Class

@@ -69,13 +69,13 @@ Partial Public Class PowerPanels
 
         Try
 
-            Call MyDialogSelectPivotMeasure.Initialize(Me.ImageList16, MyPivotMeasures)
+            Call MyDialogSelectPivotMeasure.Initialise(Me.ImageList16, MyPivotMeasures)
 
             MyDialogSelectPivotMeasure.ShowDialog(Me)
 
-            If MyDialogSelectPivotMeasure.IsOK Then
+            If MyDialogSelectPivotMeasure.DialogOk Then
 
-                MyPivotMeasure = MyDialogSelectPivotMeasure.SelectedPivotMeasure
+                MyPivotMeasure = MyDialogSelectPivotMeasure.PivotMeasure
 
             End If
 

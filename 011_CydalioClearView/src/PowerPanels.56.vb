@@ -32,12 +32,12 @@ Partial Public Class PowerPanels
 		MyEditor = New PowerMDXDesigner(Me, MyPivots.DefaultDataSource)
 		' Dispose runs in Finally, so the dialog is released even if initialisation throws.
 		Try
-			MyEditor.Initialise()
+			MyEditor.InitialiseControls()
 			MyEditor.InitialisePivotTable(MyPivots)
 			MyEditor.ShowDialog(Me)
 			' The chart is applied only on confirmation. Cancelling leaves the pivot's chart as it
 			' was.
-			If MyEditor.IsOK Then
+			If MyEditor.DialogOk Then
 				FlexGridSetGraphChart(MyPivots, MyEditor.GetGraphChart())
 			End If
 		Finally
@@ -134,8 +134,8 @@ Partial Public Class PowerPanels
 				Try
 					MyEditorWebURL.ShowDialog(Me)
 					' The result is read before the Finally block disposes the dialog.
-					If MyEditorWebURL.IsOK Then
-						MyWebURL = MyEditorWebURL.WebURL
+					If MyEditorWebURL.DialogOk Then
+						MyWebURL = MyEditorWebURL.URL
 					End If
 				Finally
 					If Not (MyEditorWebURL Is Nothing) Then MyEditorWebURL.Dispose()
@@ -160,9 +160,9 @@ Partial Public Class PowerPanels
 				MyEditorImageURL = New DialogReportPageURL(Me.ColorSchema)
 				Try
 					MyEditorImageURL.ShowDialog(Me)
-					If MyEditorImageURL.IsOK Then
-						MyReportURL = MyEditorImageURL.ReportURL
-						MyImageURL = MyEditorImageURL.ImageURL
+					If MyEditorImageURL.DialogOk Then
+						MyReportURL = MyEditorImageURL.ServerURL
+						MyImageURL = MyEditorImageURL.ReportPath
 					End If
 				Finally
 					If Not (MyEditorImageURL Is Nothing) Then MyEditorImageURL.Dispose()

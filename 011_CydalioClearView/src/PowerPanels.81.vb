@@ -48,10 +48,10 @@ Partial Public Class PowerPanels
         Try
 
             dlgChangeDataSource.ShowDialog(Me)
-            If dlgChangeDataSource.Accepted Then
+            If dlgChangeDataSource.DialogOk Then
                 ' Choice is read inside the Try, before the Finally disposes the dialog; it stays
                 ' Nothing when the user cancels.
-                ObjectDataSource = dlgChangeDataSource.Choice
+                ObjectDataSource = dlgChangeDataSource.ReplaceDataSource
             End If
 
         Finally
@@ -85,13 +85,13 @@ Partial Public Class PowerPanels
         PowerMDXDesigner = New PowerMDXDesigner(Me, PivotTable.DataSource)
         Try
 
-            PowerMDXDesigner.Initialise()
+            PowerMDXDesigner.InitialiseControls()
 
             PowerMDXDesigner.InitialisePivotTable(PivotTable)
 
             PowerMDXDesigner.ShowDialog(Me)
 
-            If PowerMDXDesigner.Accepted Then
+            If PowerMDXDesigner.DialogOk Then
                 ' The MDX is read before disposal, and the pivot table is re-rendered only when
                 ' the designer was accepted.
                 PivotTable.RenderData(PowerMDXDesigner.MDX)

@@ -176,16 +176,16 @@ Partial Public Class PowerPanels
         mvarReportGroup = Nothing
 
         'Connecting to the general repository
-        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList16, Me.DefaultIcons)
+        mvarRepositoryConnection = New FormRepositoryReport(CType(Me.SolutionClient.PowerPanelsRepositories, Global.PowerPanels.Repositories.PowerPanelsRepositories), Me.ImageList16, Me.ColorSchema)
         ' The dialog is disposed in Finally, even if ShowDialog throws.
         Try
             'Selecting the report group
             mvarRepositoryConnection.DocumentName = mvarDocumentName
             Call mvarRepositoryConnection.ShowDialog()
-            mvarCount = mvarRepositoryConnection.IsPublished
+            mvarCount = mvarRepositoryConnection.DialogOk
             If mvarCount Then
-                mvarMyReport = CType(mvarRepositoryConnection.SelectedReport, Global.PowerPanels.Repositories.Report)
-                mvarReportGroup = CType(mvarRepositoryConnection.SelectedReportGroup, Global.PowerPanels.Repositories.ReportGroup)
+                mvarMyReport = CType(mvarRepositoryConnection.Report, Global.PowerPanels.Repositories.Report)
+                mvarReportGroup = CType(mvarRepositoryConnection.ParentGroup, Global.PowerPanels.Repositories.ReportGroup)
             End If
         Finally
             'Cleaning up

@@ -480,12 +480,12 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     Using MyDialogComments As New DialogComments(Me)
-                        MyDialogComments.Comment = CType(MyData, PivotCellNote).Comment
+                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comment
                         ' The dialog is shown with the sending table as its owner.
                         MyDialogComments.ShowDialog(MySender)
 
-                        If MyDialogComments.Accepted Then
-                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comment
+                        If MyDialogComments.DialogOk Then
+                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comments
                         End If
                     End Using
 
@@ -501,11 +501,11 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     Using MyDialogComments As New DialogComments(Me)
-                        MyDialogComments.Comment = CType(MyData, PivotCellNote).Comment
+                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comment
                         MyDialogComments.ShowDialog(MySender)
 
-                        If MyDialogComments.Accepted Then
-                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comment
+                        If MyDialogComments.DialogOk Then
+                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comments
                         End If
                     End Using
             End Select

@@ -232,5 +232,14 @@ Public Class FormRepositoryReport
         End If
         UpdateButtonStatus()
     End Sub
+
+    ''' <summary>
+    ''' The name the report is published under, shown in the display name box.
+    ''' </summary>
+    Public WriteOnly Property DocumentName() As String
+        Set(ByVal value As String)
+            txtDisplayName.Text = value
+        End Set
+    End Property
 End Class
 End Namespace
