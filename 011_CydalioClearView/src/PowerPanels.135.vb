@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
                     If b Then
                         ' If this document returns no sheet, the search goes on with the later
                         ' pages.
-                        Dim mySheet As Cydalio.Win.OLAP.Source.CVReportSheet = myDoc.GetSheetByID(MyId)
+                        Dim mySheet As Cydalio.Win.OLAP.Source.CVReportSheet = myDoc.GetSheetByPanelID(MyId)
                         b = (Not mySheet Is Nothing)
                         If b Then
                             Return mySheet

@@ -119,7 +119,7 @@ Partial Public Class PowerPanels
 
             Case MySender Is RTPivotTable
 
-            Case MySender Is RTPivotGraph
+            Case MySender Is RTGraph
 
             Case MySender Is RTDAXTable
 
@@ -127,11 +127,11 @@ Partial Public Class PowerPanels
 
             Case MySender Is RTSQLTable
 
-            Case MySender Is RTConditional
+            Case MySender Is RTConditionalAnalysis
                 ' Menus are built only while the explorer panel is visible and the explorer is
                 ' still empty. That makes it a one-time build. If the panel is hidden, the build
                 ' waits until the tab is selected again with the panel shown.
-                If pnlExplorers.Visible AndAlso ConditionalExplorer.Items.Count = 0 Then
+                If DockingTabRight.Visible AndAlso ConditionalExplorer.Items.Count = 0 Then
                     SetCursor(Cursors.WaitCursor)
                     SetPanelProgress("Initialising Conditional menus...", True)
                     InitialiseConditionalMenus()
@@ -139,19 +139,19 @@ Partial Public Class PowerPanels
                     SetCursor(Cursors.Default)
                 End If
 
-            Case MySender Is RTDistribution
+            Case MySender Is RTDistributionAnalysis
                 ' Same one-time rule as the Conditional tab, checked against the node count.
-                If pnlExplorers.Visible AndAlso DistributionExplorer.Nodes.Count = 0 Then
+                If DockingTabRight.Visible AndAlso DistributionExplorer.Nodes.Count = 0 Then
                     SetCursor(Cursors.WaitCursor)
                     SetPanelProgress("Initialising Distribution menus...", True)
-                    InitialiseDistributionMenus(False)
+                    InitialiseDistibutionMenus(False)
                     SetPanelProgress(String.Empty, False)
                     SetCursor(Cursors.Default)
                 End If
 
-            Case MySender Is RTSegmentation
+            Case MySender Is RTSegmentationAnalysis
                 ' Same one-time rule as the Conditional tab, checked against the node count.
-                If pnlExplorers.Visible AndAlso SegmentationExplorer.Nodes.Count = 0 Then
+                If DockingTabRight.Visible AndAlso SegmentationExplorer.Nodes.Count = 0 Then
                     SetCursor(Cursors.WaitCursor)
                     SetPanelProgress("Initialising Segementation menus...", True)
                     InitialiseSegmentationMenus()

@@ -84,21 +84,21 @@ Partial Public Class PowerPanels
             fRoot = Me
             mySP = New DockMultiReport(fRoot, MySolutionFile.ReportSheetType)
 
-            mySP.DocumentSource = CVDocumentSourceEnum.Dashboard
+            mySP.CVDocumentSource = CVDocumentSourceEnum.Dashboard
 
             If Not String.IsNullOrEmpty(MyReport.Name) Then
                 ' Names longer than 35 characters keep the first 35 plus "...", so a
                 ' 40-character name shows as 38 characters.
                 If MyReport.Name.Length > 35 Then
-                    mySP.ReportText = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
+                    mySP.Text = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
                 Else
-                    mySP.ReportText = MyReport.Name
+                    mySP.Text = MyReport.Name
                 End If
             Else
                 If MySolutionFile.Name.Length > 35 Then
-                    mySP.ReportText = MySolutionFile.Name.Substring(0, System.Math.Min(35, MySolutionFile.Name.Length)) & "..."
+                    mySP.Text = MySolutionFile.Name.Substring(0, System.Math.Min(35, MySolutionFile.Name.Length)) & "..."
                 Else
-                    mySP.ReportText = MySolutionFile.Name
+                    mySP.Text = MySolutionFile.Name
                 End If
             End If
 

@@ -186,4 +186,15 @@ Public Class SegmentationExplorer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The segmentations the explorer lists as active, used as filters and highlighted.
+    ''' </summary>
+    Friend ReadOnly Property ActiveSegmentations As New List(Of Cydalio.Olap.Data.Segmentation)
+    Friend ReadOnly Property FilterSegmentations As New List(Of Cydalio.Olap.Data.Segmentation)
+    Friend ReadOnly Property HighlightSegmentations As New List(Of Cydalio.Olap.Data.Segmentation)
+
+    ''' <summary>
+    ''' The tree nodes that show the segmentations.
+    ''' </summary>
+    Friend ReadOnly Property SegmentationNodes As New List(Of TreeNode)
 End Class
