@@ -136,10 +136,10 @@ Partial Public Class AdomdPivotTable
     End Sub
 
     Private Sub ResetParameters()
-        If Me.Parameters.Count <= 0 Then
+        If Me.PivotParameters.Count <= 0 Then
             Exit Sub
         End If
-        For Each pp As PivotParameter In Me.Parameters
+        For Each pp As PivotParameter In Me.PivotParameters
             If Not String.IsNullOrEmpty(pp.Value) Then
                 If Not String.Equals(pp.DefaultValue, pp.Value) Then
                     ' The current value becomes the new default, so the next substitution searches
@@ -151,7 +151,7 @@ Partial Public Class AdomdPivotTable
     End Sub
 
     Public Overrides Sub ExecuteParameters()
-        If Me.Parameters.Count <= 0 Then
+        If Me.PivotParameters.Count <= 0 Then
             Exit Sub
         End If
 
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
 
         ' Parameters are applied in turn, so each one searches text that earlier parameters may
         ' already have changed.
-        For Each pp As PivotParameter In Me.Parameters
+        For Each pp As PivotParameter In Me.PivotParameters
             ' A value equal to its default is left out of the substitution.
             If Not String.Equals(pp.DefaultValue, pp.Value) Then
                 position = 0

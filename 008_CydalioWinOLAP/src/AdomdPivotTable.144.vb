@@ -24,10 +24,10 @@ Partial Public Class AdomdPivotTable
             Me.ClearCellNote(mvarCN.RowIndex, mvarCN.ColumnIndex)
             mvarAsCell = False
             If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                If Me.CellNotes Is Nothing Then
+                If Me.PivotCellNotes Is Nothing Then
                     mvarAsCell = True
                 Else
-                    If Me.CellNotes.Count <= 0 Then
+                    If Me.PivotCellNotes.Count <= 0 Then
                         mvarAsCell = True
                     End If
                 End If
@@ -44,7 +44,7 @@ Partial Public Class AdomdPivotTable
             ' Otherwise the note is looked up again by its grid position.
             If mvarAsCell = True Then
                 If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                    Me.CellNotes.Remove(mvarCN)
+                    Me.PivotCellNotes.Remove(mvarCN)
                 Else
                     Me.PivotDefinition.CellNotes.Remove(mvarCN)
                 End If
@@ -54,7 +54,7 @@ Partial Public Class AdomdPivotTable
                 mvarCellNote = Me.GetPivotCellNote(mvarCN.ColumnIndex, mvarCN.RowIndex)
                 If Not mvarCellNote Is Nothing Then
                     If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                        Me.CellNotes.Remove(mvarCellNote)
+                        Me.PivotCellNotes.Remove(mvarCellNote)
                     Else
                         Me.PivotDefinition.CellNotes.Remove(mvarCellNote)
                     End If

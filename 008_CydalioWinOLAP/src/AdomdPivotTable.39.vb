@@ -10,14 +10,14 @@ Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     Private Sub DisplayPivotGraph()
-        If Graphs.Count <= 0 Then
+        If PivotGraphs.Count <= 0 Then
             Exit Sub
         End If
 
         ' The Try wraps the whole loop, so an exception on one graph silently skips every graph
         ' after it.
         Try
-            For Each objGraph In Graphs
+            For Each objGraph In PivotGraphs
                 Dim Measure As String
                 Dim objPivotMeasure As PivotMeasure
                 Dim Measure1 As String
