@@ -218,7 +218,7 @@ Partial Public Class AdomdPivotTable
 
                     For j = 0 To MyCellSet.Axes(0).Positions.Count - 1
 
-                        mvarRankTimeMember = mvarRankMember.TimeMembers.GetItem(New RSTimeMember(MyCellSet.Axes(0).Positions(j).Members(0)), True)
+                        mvarRankTimeMember = mvarRankMember.RSTimeMembers.GetItem(New RSTimeMember(MyCellSet.Axes(0).Positions(j).Members(0)), True)
 
                         ' Any axis 2 position past the third stores nothing, but l still advances
                         ' so later cells stay aligned.

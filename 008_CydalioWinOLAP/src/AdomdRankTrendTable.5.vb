@@ -57,7 +57,7 @@ Partial Public Class AdomdRankTrendTable
                 For myRowIndex = 0 To MyCellSet.Axes(1).Positions.Count - 1
                     myRankMember = Me.RankTrends.Members.Add(New RSMember(MyCellSet.Axes(1).Positions(myRowIndex).Members(0)), True)
                     For myColIndex = 0 To MyCellSet.Axes(0).Positions.Count - 1
-                        myTimeMember = myRankMember.TimeMembers.Add(New RSTimeMember(MyCellSet.Axes(0).Positions(myColIndex).Members(0)), True)
+                        myTimeMember = myRankMember.RSTimeMembers.Add(New RSTimeMember(MyCellSet.Axes(0).Positions(myColIndex).Members(0)), True)
                         Select Case myPageIndex
                             Case 0
                                 ' Cell ordinals run with column fastest, then row, then page:

@@ -268,7 +268,7 @@ Partial Public Class AdomdRankTrendTable
                 SetCellStyle(index, firstCol, rankGraphStyle)
                 SetCellStyle(index, firstCol + 1, dataGraphStyle)
                 graphMember = mvarRSData.Members(memberIndex)
-                If graphMember.TimeMembers.Count > 0 Then
+                If graphMember.RSTimeMembers.Count > 0 Then
                     SetUserData(index, firstCol, graphMember)
                     SetUserData(index, firstCol + 1, graphMember)
                     SetUserData(index, firstCol + 2, graphMember)

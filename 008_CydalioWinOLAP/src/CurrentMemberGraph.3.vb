@@ -12,7 +12,7 @@ Partial Public Class CurrentMemberGraph
         ' leaves it blank and unrefreshed.
         Clear()
         If MyCurrentMember Is Nothing Then Return
-        If MyCurrentMember.TimeMembers.Count <= 0 Then Return
+        If MyCurrentMember.RSTimeMembers.Count <= 0 Then Return
 
         Try
             Dim Ctr1 As Integer = 0
@@ -20,9 +20,9 @@ Partial Public Class CurrentMemberGraph
             Dim j As Integer
 
             Ctr1 += 1
-            Ctr2 = MyCurrentMember.TimeMembers.Count
+            Ctr2 = MyCurrentMember.RSTimeMembers.Count
             Data.Init(Ctr1, Ctr2)
-            For Each TimeMember As IRSTimeMember In MyCurrentMember.TimeMembers
+            For Each TimeMember As IRSTimeMember In MyCurrentMember.RSTimeMembers
                 Dim k As Integer = 1
                 j += 1
                 Data.Data.SetValue(TimeMember.Value, k, j)

@@ -39,7 +39,7 @@ Partial Public Class CurrentMemberGraph
             Exit Sub
         End If
 
-        If MyCurrentMember.TimeMembers.Count <= 0 Then
+        If MyCurrentMember.RSTimeMembers.Count <= 0 Then
             Exit Sub
         End If
 
@@ -49,12 +49,12 @@ Partial Public Class CurrentMemberGraph
             i = 0
             DataCount = 0
             i = i + 1
-            DataCount = MyCurrentMember.TimeMembers.Count
+            DataCount = MyCurrentMember.RSTimeMembers.Count
             ' One data row, one column per time member; for example 4 time members gives
             ' AllocateData(1, 4), values in columns 1 to 4 and labels at indexes 0 to 3.
             Graph.AllocateData(i, DataCount)
 
-            For Each RankDatum In MyCurrentMember.TimeMembers
+            For Each RankDatum In MyCurrentMember.RSTimeMembers
                 DataRow = 1
                 DataColumn = DataColumn + 1
                 Graph.Data.SetValue(RankDatum.Rank, DataRow, DataColumn)
@@ -151,7 +151,7 @@ Partial Public Class CurrentMemberGraph
             Exit Sub
         End If
 
-        If MyCurrentMember.TimeMembers.Count <= 0 Then
+        If MyCurrentMember.RSTimeMembers.Count <= 0 Then
             Exit Sub
         End If
 
@@ -159,13 +159,13 @@ Partial Public Class CurrentMemberGraph
             i = 0
             DataCount = 0
             i = i + 1
-            DataCount = MyCurrentMember.TimeMembers.Count
+            DataCount = MyCurrentMember.RSTimeMembers.Count
             Graph.AllocateData(i, DataCount)
             ' Both arrays get the same shape, so relative rank and rank for a time member
             ' share the same column.
             Graph.AllocateData2(i, DataCount)
 
-            For Each RankDatum In MyCurrentMember.TimeMembers
+            For Each RankDatum In MyCurrentMember.RSTimeMembers
                 DataRow = 1
                 DataColumn = DataColumn + 1
                 Graph.Data.SetValue(RankDatum.RelativeRank, DataRow, DataColumn)

@@ -362,7 +362,7 @@ Partial Public Class AdomdSegmentationControl
                                     For Each _segment As SegmentationNode In mvarSelectedNode.ChildLevel.Segments
                                         If _segment.NodeType = SANodeTypeEnum.Selected Then
                                             _segment.NodeType = SANodeTypeEnum.Normal
-                                            _segment.BackColor = Me.NodeBackColor
+                                            _segment.BackColor1 = Me.NodeBackColor
                                             _segment.ForeColor = Me.NodeForeColor
                                             If Not String.IsNullOrEmpty(Me.Panel.NodeToolTip) Then
                                                 _segment.ToolTipText = Me.Panel.NodeToolTip
@@ -375,7 +375,7 @@ Partial Public Class AdomdSegmentationControl
                                 ' gets the new level below it.
                                 If mvarSelectedNode.NodeType <> SANodeTypeEnum.Remaining Then
                                     mvarSelectedNode.NodeType = SANodeTypeEnum.DrilledDown
-                                    mvarSelectedNode.BackColor = Me.DrilledNodeBackColor
+                                    mvarSelectedNode.BackColor1 = Me.DrilledNodeBackColor
                                     mvarSelectedNode.ForeColor = Me.DrilledNodeForeColor
                                     If Not String.IsNullOrEmpty(Me.Panel.DrilledNodeToolTip) Then
                                         mvarSelectedNode.ToolTipText = Me.Panel.DrilledNodeToolTip
