@@ -171,8 +171,8 @@ Namespace BIAnalysis.Segmentation
           ' When the computed text bound has zero width or height, the name is centred in the
           ' whole node bound instead.
           Call MySANode.SetTextBound(MyNodeBound)
-          myTextBound = MySANode.TextBound
-          If myTextBound.Width = 0 Or MySANode.TextBound.Height = 0 Then
+          myTextBound = MySANode.TextBounds
+          If myTextBound.Width = 0 Or MySANode.TextBounds.Height = 0 Then
             .FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
             .Trimming = StringTrimming.EllipsisCharacter
             .Alignment = StringAlignment.Center
@@ -187,9 +187,9 @@ Namespace BIAnalysis.Segmentation
             .HotkeyPrefix = Drawing.Text.HotkeyPrefix.None
             ' With a text bound height of 30 and mvarTextHeight of 14, the text starts at Y+15-7 =
             ' Y+8.
-            curY = MyNodeBound.Y + CInt(MySANode.TextBound.Height / 2) - CInt(mvarTextHeight / 2)
-            rect = New RectangleF(MySANode.TextBound.X, curY _
-                                  , MySANode.TextBound.Width, MySANode.TextBound.Height)
+            curY = MyNodeBound.Y + CInt(MySANode.TextBounds.Height / 2) - CInt(mvarTextHeight / 2)
+            rect = New RectangleF(MySANode.TextBounds.X, curY _
+                                  , MySANode.TextBounds.Width, MySANode.TextBounds.Height)
             ' 1. draw category name
             Call e.Graphics.DrawString(MySANode.NDName, myfont, bgBrush, rect, format)
           End If

@@ -38,7 +38,7 @@ Namespace Win.OLAP
             Select Case True
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Dimension)
                     Dim MyDimension As Cydalio.Connectors.Olap.Dimension = CType(MyData, Cydalio.Connectors.Olap.Dimension)
-                    If MyDimension.Visible AndAlso MyDimension.Hierarchies.Count > 0 Then
+                    If MyDimension.IsVisible AndAlso MyDimension.Hierarchies.Count > 0 Then
                         ' A dimension is placed through its first hierarchy only. The other
                         ' hierarchies of the dimension are not looked at for the position check,
                         ' the Tags or the submenus.

@@ -69,7 +69,7 @@ Partial Public Class DialogDesignHierarchy
         Try
             ' Only the first visible dimension is added. The loop exits right after it.
             For Each MyDimension In m_OlapDataEngine.Cube.Dimensions
-                If MyDimension.Visible Then
+                If MyDimension.IsVisible Then
                     AddDimensionToTree(MyDimension)
                     If Me.tvwSelectedObjects.Nodes.Count > 0 Then
                         ' Collapses whatever AddDimensionToTree built, then opens only the first

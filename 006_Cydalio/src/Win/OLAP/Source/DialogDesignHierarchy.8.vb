@@ -13,7 +13,7 @@ Namespace Win.OLAP.Source
             Dim MyMeasureGroup As MeasureGroup
             Dim MyNode As TreeNode
 
-            If Not MyDimension.Visible Then Exit Sub
+            If Not MyDimension.IsVisible Then Exit Sub
             MyLevel = CType(MyDimension.Hierarchies(0).Levels, Levels)
             If MyLevel IsNot Nothing AndAlso MyLevel.Count > 0 Then
                 For Each MyLevel1 As Level In MyLevel
@@ -59,7 +59,7 @@ Namespace Win.OLAP.Source
             Dim MyNode As TreeNode
 
             MyDimension = CType(ParentNode.Tag, Dimension)
-            If Not MyDimension.Visible Then Exit Sub
+            If Not MyDimension.IsVisible Then Exit Sub
             MyLevel = CType(MyDimension.Hierarchies(0).Levels, Levels)
             If MyLevel IsNot Nothing AndAlso MyLevel.Count > 0 Then
                 For Each MyLevel1 As Level In MyLevel
