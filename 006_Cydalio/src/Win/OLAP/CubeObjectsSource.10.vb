@@ -83,10 +83,10 @@ Namespace Win.OLAP
                                     ' must match it exactly. Measures whose folder is just "Sales"
                                     ' are not listed under this node.
                                     SplitDf &= DfNodes(i)
-                                    If Not Mg.GetMeasures(False) Is Nothing AndAlso _
-                                        Mg.GetMeasures(False).Count > 0 Then
+                                    If Not Mg.Measures(False) Is Nothing AndAlso _
+                                        Mg.Measures(False).Count > 0 Then
                                         Dim Ms As Measures
-                                        Ms = CType(Mg.GetMeasures(False), Measures)
+                                        Ms = CType(Mg.Measures(False), Measures)
                                         For Each Msr In Ms
                                             If Msr.DisplayFolder IsNot Nothing AndAlso Msr.DisplayFolder.Equals(SplitDf) Then
                                                 Dim Tm As TreeNode
@@ -117,10 +117,10 @@ Namespace Win.OLAP
                     Catch ex As Exception
                     End Try
                 Else
-                    If Not Mg.GetMeasures(False) Is Nothing AndAlso _
-                        Mg.GetMeasures(False).Count > 0 Then
+                    If Not Mg.Measures(False) Is Nothing AndAlso _
+                        Mg.Measures(False).Count > 0 Then
                         Dim Ms As Measures
-                        Ms = CType(Mg.GetMeasures(False), Measures)
+                        Ms = CType(Mg.Measures(False), Measures)
                         For Each Msr In Ms
                             If Msr.DisplayFolder IsNot Nothing AndAlso Msr.DisplayFolder.Equals(Df.Path) Then
                                 Dim Tm As TreeNode

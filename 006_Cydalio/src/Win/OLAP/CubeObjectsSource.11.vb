@@ -182,7 +182,7 @@ Namespace Win.OLAP
                 If lvlLevel.MemberCount >= lvlLevel.Hierarchy.Maxmembers Then
                     lvlMembers = SelectLevelMembers(lvlLevel)
                 Else
-                    lvlMembers = lvlLevel.Cube.GetMembers(lvlLevel)
+                    lvlMembers = lvlLevel.Cube.Members(lvlLevel)
                 End If
 
                 lvlFlag = lvlMembers IsNot Nothing AndAlso lvlMembers.Count > 0

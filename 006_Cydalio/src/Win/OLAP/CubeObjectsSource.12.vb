@@ -23,7 +23,7 @@ Partial Public Class CubeObjectsSource
             Dim MyMembers As Members = Nothing
             ' A level whose member count equals MaxMembers already counts as too large, and the
             ' user picks a subset instead.
-            If MyLevel.MembersCount >= MyLevel.Hierarchy.MaxMembers Then
+            If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
                 MyMembers = SelectLevelMembers(MyLevel)
             Else
                 MyMembers = Provider.GetLevelMembers(MyLevel)
@@ -73,7 +73,7 @@ Partial Public Class CubeObjectsSource
             If MyLevel Is Nothing Then Exit Sub
 
             Dim MyMembers As Members = Nothing
-            If MyLevel.MembersCount >= MyLevel.Hierarchy.MaxMembers Then
+            If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
                 MyMembers = SelectLevelMembers(MyLevel)
             Else
                 MyMembers = MyLevel.Cube.GetLevelMembers(MyLevel)
@@ -155,7 +155,7 @@ Partial Public Class CubeObjectsSource
 
         MyLevel = CType(ParentNode.Tag, Level)
         Dim MyMembers As Members = Nothing
-        If MyLevel.MembersCount >= MyLevel.Hierarchy.MaxMembers Then
+        If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
             MyMembers = SelectLevelMembers(MyLevel)
         Else
             MyMembers = Provider.GetLevelMembers(MyLevel)

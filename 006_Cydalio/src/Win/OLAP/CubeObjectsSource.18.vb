@@ -81,7 +81,7 @@ Partial Public Class CubeObjectsSource
 
                 mvarCalculatedMembers = CType(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.CalculatedMembers)
                 mvarHierarchy = CType(mvarCalculatedMembers.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-                mvarMembers = mvarHierarchy.GetCalculatedMembers(True)
+                mvarMembers = mvarHierarchy.CalculatedMembers(True)
 
                 For Each cm As Cydalio.Connectors.Olap.CalculatedMember In mvarMembers
                     ' The image indexes 84 here and 90 for sets must match those used when the
@@ -101,7 +101,7 @@ Partial Public Class CubeObjectsSource
 
                 mvarCalculatedSets = CType(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.CalculatedSets)
                 mvarHierarchy = CType(mvarCalculatedSets.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-                mvarSets = mvarHierarchy.GetCalculatedSets(True)
+                mvarSets = mvarHierarchy.CalculatedSets(True)
 
                 For Each cs As Cydalio.Connectors.Olap.CalculatedSet In mvarSets
                     mvarNode = New System.Windows.Forms.TreeNode(cs.Name, 90, 90)
@@ -129,7 +129,7 @@ Partial Public Class CubeObjectsSource
 
                 mvarCalculatedMembers = CType(mvarParentNode.Tag, Cydalio.Connectors.Olap.CalculatedMembers)
                 mvarHierarchy = CType(mvarCalculatedMembers.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-                mvarMembers = mvarHierarchy.GetCalculatedMembers(True)
+                mvarMembers = mvarHierarchy.CalculatedMembers(True)
 
                 For Each cm As Cydalio.Connectors.Olap.CalculatedMember In mvarMembers
                     mvarNode = New System.Windows.Forms.TreeNode(cm.Name, 84, 84)
@@ -155,7 +155,7 @@ Partial Public Class CubeObjectsSource
 
                 mvarCalculatedSets = CType(mvarParentNode.Tag, Cydalio.Connectors.Olap.CalculatedSets)
                 mvarHierarchy = CType(mvarCalculatedSets.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-                mvarSets = mvarHierarchy.GetCalculatedSets(True)
+                mvarSets = mvarHierarchy.CalculatedSets(True)
 
                 For Each cs As Cydalio.Connectors.Olap.CalculatedSet In mvarSets
                     mvarNode = New System.Windows.Forms.TreeNode(cs.Name, 90, 90)
@@ -170,7 +170,7 @@ Partial Public Class CubeObjectsSource
                 mvarMeasureGroup = CType(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.MeasureGroup)
                 ' The measures are fetched before the children are cleared, so a failing call
                 ' leaves the old children in place.
-                mvarMeasures = mvarMeasureGroup.GetMeasures(True)
+                mvarMeasures = mvarMeasureGroup.Measures(True)
 
                 Me.SelectedNode.Nodes.Clear()
 
@@ -199,7 +199,7 @@ Partial Public Class CubeObjectsSource
                 mvarSetGroup = CType(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.NamedSetGroup)
                 ' The named sets are fetched before the children are cleared, so a failing call
                 ' leaves the old children in place.
-                mvarNamedSets = mvarSetGroup.GetNamedSets(True)
+                mvarNamedSets = mvarSetGroup.NamedSets(True)
 
                 Me.SelectedNode.Nodes.Clear()
                 Me.LoadNamedSetNodes(Me.SelectedNode)

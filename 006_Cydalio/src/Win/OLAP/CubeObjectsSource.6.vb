@@ -102,7 +102,7 @@ Partial Public Class CubeObjectsSource
 
         NodeNamedSets = New TreeNode("Named Sets", 92, 92)
         Call Me.Nodes.Add(NodeNamedSets)
-        NodeNamedSets.Tag = Me.mvarCube.GetNamedSets(False)
+        NodeNamedSets.Tag = Me.mvarCube.NamedSets(False)
         Call Me.AddNamedSetsNode(NodeNamedSets)
 
         Call Me.EndUpdate()

@@ -83,7 +83,7 @@ Partial Public Class CubeObjectsSource
             ParentNode.Nodes.Add(kLevelNode)
 
             If MyIncludeMembers Then
-                If klevel.MembersCount > 0 Then
+                If klevel.MemberCount > 0 Then
                     ' This placeholder child makes the tree show an expand button. It is only
                     ' added when members are requested and the level has any.
                     kLevelNode.Nodes.Add(New TreeNode("_node_Dummy_"))
@@ -124,10 +124,10 @@ Partial Public Class CubeObjectsSource
 
         kCalculatedMembersNode = New TreeNode("Calculated Members", 9, 9)
         ' The Tag holds the result for True, while the child nodes list the result for False.
-        kCalculatedMembersNode.Tag = FoundHierarchy.GetCalculatedMembers(True)
+        kCalculatedMembersNode.Tag = FoundHierarchy.CalculatedMembers(True)
 
-        If FoundHierarchy.GetCalculatedMembers(False).Count > 0 Then
-            For Each kCalculatedMember In FoundHierarchy.GetCalculatedMembers(False)
+        If FoundHierarchy.CalculatedMembers(False).Count > 0 Then
+            For Each kCalculatedMember In FoundHierarchy.CalculatedMembers(False)
                 kCalculatedMemberNode = New TreeNode(kCalculatedMember.Name, 84, 84)
                 kCalculatedMemberNode.Tag = kCalculatedMember
                 kCalculatedMembersNode.Nodes.Add(kCalculatedMemberNode)
@@ -135,10 +135,10 @@ Partial Public Class CubeObjectsSource
         End If
 
         kCalculatedSetsNode = New TreeNode("Calculated Sets", 9, 9)
-        kCalculatedSetsNode.Tag = FoundHierarchy.GetCalculatedSets(True)
+        kCalculatedSetsNode.Tag = FoundHierarchy.CalculatedSets(True)
 
-        If FoundHierarchy.GetCalculatedSets(False).Count > 0 Then
-            For Each kCalculatedSet In FoundHierarchy.GetCalculatedSets(False)
+        If FoundHierarchy.CalculatedSets(False).Count > 0 Then
+            For Each kCalculatedSet In FoundHierarchy.CalculatedSets(False)
                 kCalculatedSetNode = New TreeNode(kCalculatedSet.Name, 90, 90)
                 kCalculatedSetNode.Tag = kCalculatedSet
                 kCalculatedSetsNode.Nodes.Add(kCalculatedSetNode)

@@ -155,7 +155,7 @@ Namespace Win.OLAP
                             ShowModeInfo.Append(SM.ToString)
                             ' Any other ShowMode value is written into the show-mode text but does
                             ' not trigger SaveSparklines.
-                            Select Case SM.ShowMode
+                            Select Case SM.PivotShowMode
                                 Case PivotShowMode.Left
                                     IsSaved = True
                                 Case PivotShowMode.Right
@@ -198,7 +198,7 @@ Namespace Win.OLAP
                         ' written twice. Sparklines on a side with no matching show mode are left
                         ' out.
                         For Each SM As CalculatedRowCol In PivotShowModes
-                            Select Case SM.ShowMode
+                            Select Case SM.PivotShowMode
                                 Case PivotShowMode.Left
 
                                     For Each sparkline As SparklineInfo In Sparklines

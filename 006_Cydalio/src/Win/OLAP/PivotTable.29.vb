@@ -27,8 +27,8 @@ Partial Public MustInherit Class PivotTable
             ' DirectCast lets Nothing through, which the check below handles, but a stored object
             ' of another type throws InvalidCastException.
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageLeft"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CBool(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CBool(Prop.Value())
             Else
                 res = False
             End If
@@ -57,8 +57,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As Boolean
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageRight"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CBool(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CBool(Prop.Value())
             Else
                 res = False
             End If
@@ -85,8 +85,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumTopSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -104,8 +104,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumBottomSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -121,8 +121,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumLeftSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -138,8 +138,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumRightSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -159,8 +159,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageTopSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -176,8 +176,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageBottomSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -193,8 +193,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageLeftSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If
@@ -210,8 +210,8 @@ Partial Public MustInherit Class PivotTable
         Get
             Dim res As String
             Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageRightSelected"), PivotProperty)
-            If (Prop IsNot Nothing AndAlso Prop.GetValue IsNot Nothing) Then
-                res = CStr(Prop.GetValue())
+            If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
+                res = CStr(Prop.Value())
             Else
                 res = String.Empty
             End If

@@ -114,7 +114,7 @@ Partial Public Class DialogDesignHierarchy
         If HasLookOutMembers Then
             Members = Me.SelectLevelMembers(CallerLevel)
         Else
-            Members = CallerLevel.Cube.GetMembers(CallerLevel)
+            Members = CallerLevel.Cube.Members(CallerLevel)
         End If
 
         MyTreeView.BeginUpdate()

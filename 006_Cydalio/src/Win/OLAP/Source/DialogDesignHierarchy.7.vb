@@ -85,8 +85,8 @@ Partial Public Class DialogDesignHierarchy
                                             lCurrentPath = lCurrentPath & "\"
                                         End If
                                         lCurrentPath = lCurrentPath & lSubFolder(lCurrent)
-                                        If oMeasureGroup.GetMeasures(False) IsNot Nothing AndAlso oMeasureGroup.GetMeasures(False).Count > 0 Then
-                                            oMeasures = oMeasureGroup.GetMeasures(False)
+                                        If oMeasureGroup.Measures(False) IsNot Nothing AndAlso oMeasureGroup.Measures(False).Count > 0 Then
+                                            oMeasures = oMeasureGroup.Measures(False)
                                             For Each oMeasure In oMeasures
                                                 If oMeasure.DisplayFolder IsNot Nothing AndAlso oMeasure.DisplayFolder.Equals(lCurrentPath) Then
                                                     ' Measures with an Expression get image 78, others
@@ -124,8 +124,8 @@ Partial Public Class DialogDesignHierarchy
                 Catch ex As Exception
                 End Try
             Else
-                If oMeasureGroup.GetMeasures(False) IsNot Nothing AndAlso oMeasureGroup.GetMeasures(False).Count > 0 Then
-                    oMeasures = oMeasureGroup.GetMeasures(False)
+                If oMeasureGroup.Measures(False) IsNot Nothing AndAlso oMeasureGroup.Measures(False).Count > 0 Then
+                    oMeasures = oMeasureGroup.Measures(False)
                     For Each oMeasure In oMeasures
                         If oMeasure.DisplayFolder IsNot Nothing AndAlso oMeasure.DisplayFolder.Equals(oMeasureDisplayFolder.Name) Then
                             If oMeasure.Expression = "" Then

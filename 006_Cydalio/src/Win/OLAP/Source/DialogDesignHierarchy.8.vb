@@ -109,7 +109,7 @@ Namespace Win.OLAP.Source
 
             ' Only GetMeasures(False) decides whether anything is listed, so a group it returns
             ' empty for gets no measure nodes even if Measures has items.
-            If MyMeasureGroup.GetMeasures(False) IsNot Nothing AndAlso MyMeasureGroup.GetMeasures(False).Count > 0 Then
+            If MyMeasureGroup.Measures(False) IsNot Nothing AndAlso MyMeasureGroup.Measures(False).Count > 0 Then
                 ' For server types above zero, a group with related dimensions lists Measures;
                 ' every other case lists GetMeasures(False).
                 If mvarHierarchy.Cube.Catalog.ServerType > 0 Then
@@ -117,13 +117,13 @@ Namespace Win.OLAP.Source
                         If MyMeasureGroup.Dimensions.Count > 0 Then
                             MyMeasures = CType(MyMeasureGroup.Measures, Measures)
                         Else
-                            MyMeasures = CType(MyMeasureGroup.GetMeasures(False), Measures)
+                            MyMeasures = CType(MyMeasureGroup.Measures(False), Measures)
                         End If
                     Else
-                        MyMeasures = CType(MyMeasureGroup.GetMeasures(False), Measures)
+                        MyMeasures = CType(MyMeasureGroup.Measures(False), Measures)
                     End If
                 Else
-                    MyMeasures = CType(MyMeasureGroup.GetMeasures(False), Measures)
+                    MyMeasures = CType(MyMeasureGroup.Measures(False), Measures)
                 End If
 
                 For Each MyMeasure In MyMeasures

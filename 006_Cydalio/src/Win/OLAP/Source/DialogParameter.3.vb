@@ -108,16 +108,16 @@ Namespace Win.OLAP.Source
             Try
 
                 '-- 2018.01.20
-                If dlgDefaultValues.Width < Me.TextDefaultValue.Width Then
+                If dlgDefaultValues.Width < Me.txtDefaultValue.Width Then
 
                     ' The popup is widened to at least the default-value field's width and is
                     ' never narrowed.
-                    dlgDefaultValues.Width = Me.TextDefaultValue.Width
+                    dlgDefaultValues.Width = Me.txtDefaultValue.Width
 
                 End If
 
                 '--- 
-                location = Me.PointToScreen(New Point(Me.PanelDefaultValue.Left + Me.TextDefaultValue.Left, Me.PanelDefaultValue.Top + Me.TextDefaultValue.Bottom))
+                location = Me.PointToScreen(New Point(Me.PanelDefaultValue.Left + Me.txtDefaultValue.Left, Me.PanelDefaultValue.Top + Me.txtDefaultValue.Bottom))
 
                 '-- 2018.01.16
                 dlgDefaultValues.StartPosition = FormStartPosition.Manual
@@ -159,9 +159,9 @@ Namespace Win.OLAP.Source
             Try
 
                 ' Trim makes whitespace-only names, captions or default values count as empty.
-                hasValue = Me.TextName.Text.Trim.Length > 0
+                hasValue = Me.txtName.Text.Trim.Length > 0
                 hasValue = hasValue AndAlso Me.TextCaption.Text.Trim.Length > 0
-                hasValue = hasValue AndAlso Me.TextDefaultValue.Text.Trim.Length > 0
+                hasValue = hasValue AndAlso Me.txtDefaultValue.Text.Trim.Length > 0
                 hasValue = hasValue AndAlso IsNumeric(Me.TextMaxLength.Text)
 
                 If Me.RBAvailableValuesSpecify.Checked Then

@@ -88,7 +88,7 @@ Partial Public Class DialogParameterCurrentValue
 
             Select Case FO
                 Case FilterOptionEnum.AllMembers
-                    MyColl = CType(StartLevel.Cube.GetMembers(StartLevel), Members)
+                    MyColl = CType(StartLevel.Cube.Members(StartLevel), Members)
                 Case FilterOptionEnum.Simple, FilterOptionEnum.Pattern
                     SC = CType(Dlg.SearchCriteria, SearchConditions)
                     MyReturn = Not SC Is Nothing AndAlso SC.Count > 0
@@ -135,7 +135,7 @@ Partial Public Class DialogParameterCurrentValue
         If MyLevel.CountMembers >= MyLevel.Connection.MaxMembers Then
             Coll = SelectLevelMembers(MyLevel)
         Else
-            Coll = CType(MyLevel.Cube.GetMembers(MyLevel), Members)
+            Coll = CType(MyLevel.Cube.Members(MyLevel), Members)
         End If
 
         MyTreeView.BeginUpdate()

@@ -42,7 +42,7 @@ Namespace Win.OLAP.Source
             ' This call is required by the designer.
             Me.InitializeComponent()
             'Add any initialization after the InitializeComponent() call.
-            Me.InitializeControls()
+            Me.InitialiseControls()
             Try
                 Me.RibbonButtonOk.SmallImage = My.Resources.Ok16
                 Me.RibbonButtonCancel.SmallImage = My.Resources.Cancel16

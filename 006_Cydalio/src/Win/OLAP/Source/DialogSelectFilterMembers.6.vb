@@ -156,13 +156,13 @@ Namespace Win.OLAP.Source
                     If Me.Hierarchy.IsMeasures Then
                         Try
                             Dim MyMeasureGroups As MeasureGroups
-                            Dim MyMeasuresLevel As Level = Me.Hierarchy.Cube.MeasuresLevel
+                            Dim MyMeasuresLevel As Level = Me.Hierarchy.Cube.MeasureLevel
                             If MyMeasuresLevel IsNot Nothing Then
                                 MyMeasureGroups = MyMeasuresLevel.GetMeasureGroups(True)
                                 If MyMeasureGroups IsNot Nothing AndAlso MyMeasureGroups.Count > 0 Then
                                     For Each MyMeasureGroup As MeasureGroup In MyMeasureGroups
-                                        If MyMeasureGroup.GetMeasures(False) IsNot Nothing AndAlso MyMeasureGroup.GetMeasures(False).Count > 0 Then
-                                            For Each MyMeasure As Measure In MyMeasureGroup.GetMeasures(False)
+                                        If MyMeasureGroup.Measures(False) IsNot Nothing AndAlso MyMeasureGroup.Measures(False).Count > 0 Then
+                                            For Each MyMeasure As Measure In MyMeasureGroup.Measures(False)
                                                 Dim MyCalculatedMember As CalculatedMember
                                                 Dim MyMeasureNode As TreeNode
                                                 ' Each measure is wrapped as a CalculatedMember on
@@ -185,7 +185,7 @@ Namespace Win.OLAP.Source
                         End Try
                     Else
                         Try
-                            Dim MyCalculatedMembers As CalculatedMembers = Me.Hierarchy.GetCalculatedMembers(True)
+                            Dim MyCalculatedMembers As CalculatedMembers = Me.Hierarchy.CalculatedMembers(True)
                             For Each MyCalculatedMember As CalculatedMember In MyCalculatedMembers
                                 Dim MyCalculatedNode As TreeNode
                                 MyCalculatedNode = New TreeNode(MyCalculatedMember.Name, 84, 84)
@@ -251,7 +251,7 @@ Namespace Win.OLAP.Source
                     ' The pieces are joined with pipe separators before FormatQuery. For
                     ' expression X the input is "SELECT|{|X}|ON AXIS(0)|FROM|[CubeName]".
                     MyQuery = FormatQuery(MyQuery)
-                    MyMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, MyQuery)
+                    MyMembers = mvarHierarchy.Cube.Members(mvarHierarchy, MyQuery)
                     ' If the query returns no members, the tree is left as it was.
                     If MyMembers IsNot Nothing AndAlso MyMembers.Count > 0 Then
                         Initialize(MyMembers)

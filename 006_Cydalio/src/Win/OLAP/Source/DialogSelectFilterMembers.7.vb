@@ -58,7 +58,7 @@ Partial Public Class DialogSelectFilterMembers
 
             ' The query always runs against the hierarchy in mvarHierarchy, even when the level or
             ' member passed in came from elsewhere.
-            vMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, vMDXStatement)
+            vMembers = mvarHierarchy.Cube.Members(mvarHierarchy, vMDXStatement)
 
             vHasValidConditions = (vMembers IsNot Nothing AndAlso vMembers.Count > 0)
 
@@ -104,7 +104,7 @@ Partial Public Class DialogSelectFilterMembers
             vMDXStatement &= "[" & mvarHierarchy.Cube.Name & "]"
             vMDXStatement = FormatMDXStatement(vMDXStatement)
 
-            vMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, vMDXStatement)
+            vMembers = mvarHierarchy.Cube.Members(mvarHierarchy, vMDXStatement)
 
             vHasValidConditions = (vMembers IsNot Nothing AndAlso vMembers.Count > 0)
 
@@ -148,7 +148,7 @@ Partial Public Class DialogSelectFilterMembers
             vMDXStatement &= "[" & mvarHierarchy.Cube.Name & "]"
             vMDXStatement = FormatMDXStatement(vMDXStatement)
 
-            vMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, vMDXStatement)
+            vMembers = mvarHierarchy.Cube.Members(mvarHierarchy, vMDXStatement)
 
             vHasValidConditions = (vMembers IsNot Nothing AndAlso vMembers.Count > 0)
 
@@ -193,7 +193,7 @@ Partial Public Class DialogSelectFilterMembers
             vMDXStatement &= "[" & mvarHierarchy.Cube.Name & "]"
             vMDXStatement = FormatMDXStatement(vMDXStatement)
 
-            vMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, vMDXStatement)
+            vMembers = mvarHierarchy.Cube.Members(mvarHierarchy, vMDXStatement)
 
             vHasValidConditions = (vMembers IsNot Nothing AndAlso vMembers.Count > 0)
 
@@ -237,7 +237,7 @@ Partial Public Class DialogSelectFilterMembers
             vMDXStatement &= "[" & mvarHierarchy.Cube.Name & "]"
             vMDXStatement = FormatMDXStatement(vMDXStatement)
 
-            vMembers = mvarHierarchy.Cube.GetMembers(mvarHierarchy, vMDXStatement)
+            vMembers = mvarHierarchy.Cube.Members(mvarHierarchy, vMDXStatement)
 
             vHasValidConditions = (vMembers IsNot Nothing AndAlso vMembers.Count > 0)
 

@@ -81,7 +81,7 @@ Namespace Win.OLAP.Source
 
                             MyMemberSql = FormatQuery(MyMemberSql)
 
-                            MyMembersCollection = mvarHierarchy.Cube.GetMembers(mvarHierarchy, MyMemberSql)
+                            MyMembersCollection = mvarHierarchy.Cube.Members(mvarHierarchy, MyMemberSql)
 
                             ' The tree is replaced only when members come back, so an empty or
                             ' failed query leaves the previous list in place.
@@ -156,7 +156,7 @@ Namespace Win.OLAP.Source
 
                                         MySearchSql = FormatQuery(MySearchSql)
 
-                                        Dim MySearchMembers As Members = mvarHierarchy.Cube.GetMembers(mvarHierarchy, MySearchSql)
+                                        Dim MySearchMembers As Members = mvarHierarchy.Cube.Members(mvarHierarchy, MySearchSql)
 
                                         If Not MySearchMembers Is Nothing AndAlso MySearchMembers.Count > 0 Then
 

@@ -145,8 +145,8 @@ Namespace Win.OLAP.Source
 
                     If Me.mvarHierarchy Is Nothing Then Return False
 
-                    If Me.mvarHierarchy.GetCalculatedSets(True).Count > 0 Then
-                        For Each _CalculatedSet In Me.mvarHierarchy.GetCalculatedSets(False)
+                    If Me.mvarHierarchy.CalculatedSets(True).Count > 0 Then
+                        For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
                             ' ToUpper makes this comparison case-insensitive under the current
                             ' culture, e.g. "top10" matches "TOP10".
                             If _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper Then Return True
@@ -157,8 +157,8 @@ Namespace Win.OLAP.Source
 
                     If Me.mvarHierarchy Is Nothing Then Return False
 
-                    If Me.mvarHierarchy.GetCalculatedSets(True).Count > 0 Then
-                        For Each _CalculatedSet In Me.mvarHierarchy.GetCalculatedSets(False)
+                    If Me.mvarHierarchy.CalculatedSets(True).Count > 0 Then
+                        For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
                             If _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper Then Return True
                         Next
                     End If
@@ -186,9 +186,9 @@ Namespace Win.OLAP.Source
 
             If Me.mvarHierarchy Is Nothing Then Return False
             ' Checked before iterating, so an empty list returns False without walking it.
-            If Me.mvarHierarchy.GetCalculatedSets(True).Count <= 0 Then Return False
+            If Me.mvarHierarchy.CalculatedSets(True).Count <= 0 Then Return False
 
-            For Each _CalculatedSet In Me.mvarHierarchy.GetCalculatedSets(False)
+            For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
                 _BreakCondition = _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper
                 If _BreakCondition Then Return True
             Next

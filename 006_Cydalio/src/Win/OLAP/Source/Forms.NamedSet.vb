@@ -46,7 +46,7 @@ Namespace Win.OLAP.Source
             ' reads as a cancel.
             mvarDialogOk = False
             Me.txtName.Text = ""
-            Me.txtGroup.Text = ""
+            Me.TextGroup.Text = ""
             Me.AllowDrop = True
 
             'Set iColorSchema Items
@@ -97,7 +97,7 @@ Namespace Win.OLAP.Source
             ' The container must be a NamedSetGroup or this cast throws; if it is Nothing, reading
             ' its Name on the next line fails instead.
             mvarNamedSetGroup = CType(mvarNamedSet.Container, Cydalio.Connectors.Olap.NamedSetGroup)
-            Me.txtGroup.Text = mvarNamedSetGroup.Name
+            Me.TextGroup.Text = mvarNamedSetGroup.Name
             Me.AllowDrop = True
 
             'Set iColorSchema Items
@@ -139,7 +139,7 @@ Namespace Win.OLAP.Source
             mvarCaller = MyCaller
             mvarNamedSetGroup = MyNamedSetGroup
             mvarCube = CType(mvarNamedSetGroup.Cube, Cydalio.Connectors.Olap.Cube)
-            Me.txtGroup.Text = mvarNamedSetGroup.Name
+            Me.TextGroup.Text = mvarNamedSetGroup.Name
             ImageList16 = MyImageList16
             mvarDialogOk = False
             Me.AllowDrop = True
