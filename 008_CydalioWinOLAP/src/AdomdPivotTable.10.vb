@@ -35,7 +35,7 @@ Partial Public Class AdomdPivotTable
                     myPivotDataBar = CType(Member, PivotDataBar)
                     ' String.Equals on two strings is ordinal and case-sensitive, and two
                     ' Nothing names count as equal.
-                    If String.Equals(myPivotDataBar.Measure.UniqueName, myPivotMeasure.UniqueName) Then
+                    If String.Equals(myPivotDataBar.Measure.UniqueName, myPivotMeasure.Name) Then
                         Me.SetUserData(0, ColIndex, Nothing)
                     End If
                 Next ColIndex
@@ -47,7 +47,7 @@ Partial Public Class AdomdPivotTable
                     If MyObject Is Nothing Then Continue For
                     If Not MyObject.GetType() Is GetType(PivotDataBar) Then Exit Sub
                     DataBar = CType(MyObject, PivotDataBar)
-                    If String.Equals(DataBar.Measure.UniqueName, myPivotMeasure.UniqueName) Then
+                    If String.Equals(DataBar.Measure.UniqueName, myPivotMeasure.Name) Then
                         Me.SetUserData(RowIndex, 0, Nothing)
                     End If
                 Next RowIndex

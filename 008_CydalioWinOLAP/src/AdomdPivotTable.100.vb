@@ -181,7 +181,7 @@ Partial Public Class AdomdPivotTable
                                             ' member of one measure. Example: Sales 10 and 30 plus
                                             ' Cost 5 in one row give 40 in the Sales column.
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                                 CellValue = Me.GetCellValue(RowIndex, ColIndex)
                                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                     Total += CDbl(CellValue)
@@ -292,7 +292,7 @@ Partial Public Class AdomdPivotTable
                                         If Me.Cols(ColIndex).UserData Is Nothing Then
                                             CellMeasure = Me.GetMeasureOfCell(RowIndex, ColIndex)
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                                 CellValue = Me.GetCellValue(RowIndex, ColIndex)
                                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                     Total += CDbl(CellValue)
@@ -412,7 +412,7 @@ Partial Public Class AdomdPivotTable
                             ' total is compared with totals of the same measure.
                             CellMeasure = Me.GetMeasureOfCell(NewRow.Index, ColIndex)
                             If Not CellMeasure Is Nothing AndAlso _
-                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                 CellValue = Me.GetData(NewRow.Index, ColIndex)
                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                     Total += CDbl(CellValue)
@@ -425,7 +425,7 @@ Partial Public Class AdomdPivotTable
                             For ColIndex = ColStart To Me.Cols.Count - 1
                                 CellMeasure = Me.GetMeasureOfCell(NewRow.Index, ColIndex)
                                 If Not CellMeasure Is Nothing AndAlso _
-                                    String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                    String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                     CellValue = Me.GetData(NewRow.Index, ColIndex)
                                     If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                         Me.SetData(NewRow.Index, ColIndex, _
@@ -489,7 +489,7 @@ Partial Public Class AdomdPivotTable
                         For ColIndex = ColStart To Me.Cols.Count - 1
                             CellMeasure = Me.GetMeasureOfCell(NewRow.Index, ColIndex)
                             If Not CellMeasure Is Nothing AndAlso _
-                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                 CellValue = Me.GetData(NewRow.Index, ColIndex)
                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                     Total += CDbl(CellValue)
@@ -501,7 +501,7 @@ Partial Public Class AdomdPivotTable
                             For ColIndex = ColStart To Me.Cols.Count - 1
                                 CellMeasure = Me.GetMeasureOfCell(NewRow.Index, ColIndex)
                                 If Not CellMeasure Is Nothing AndAlso _
-                                    String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                    String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                     CellValue = Me.GetData(NewRow.Index, ColIndex)
                                     If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                         Me.SetData(NewRow.Index, ColIndex, _
@@ -616,7 +616,7 @@ Partial Public Class AdomdPivotTable
                                         If Me.Rows(RowIndex).UserData Is Nothing Then
                                             CellMeasure = Me.GetMeasureOfCell(RowIndex, ColIndex)
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                                 CellValue = Me.GetCellValue(RowIndex, ColIndex)
                                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                     Total += CDbl(CellValue)
@@ -715,7 +715,7 @@ Partial Public Class AdomdPivotTable
                                         If Me.Rows(RowIndex).UserData Is Nothing Then
                                             CellMeasure = Me.GetMeasureOfCell(RowIndex, ColIndex)
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(MyMeasure.UniqueName, CellMeasure.UniqueName) Then
+                                                String.Equals(MyMeasure.Name, CellMeasure.Name) Then
                                                 CellValue = Me.GetCellValue(RowIndex, ColIndex)
                                                 If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                     Total += CDbl(CellValue)
@@ -833,7 +833,7 @@ Partial Public Class AdomdPivotTable
                                         If Me.Rows(RowIndex).UserData Is Nothing Then
                                             CellMeasure = Me.GetMeasureOfCell(RowIndex, ValueIndex)
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(CellMeasure.UniqueName, MyMeasure.UniqueName) Then
+                                                String.Equals(CellMeasure.Name, MyMeasure.Name) Then
                                                 CellValue = Me.GetData(RowIndex, NewColumn.Index)
                                                 If Not CellValue Is Nothing Then
                                                     Total += CDbl(CellValue)
@@ -849,7 +849,7 @@ Partial Public Class AdomdPivotTable
                                             If Me.Rows(RowIndex).UserData Is Nothing Then
                                                 CellMeasure = Me.GetMeasureOfCell(RowIndex, ValueIndex)
                                                 If Not CellMeasure Is Nothing AndAlso _
-                                                    String.Equals(CellMeasure.UniqueName, MyMeasure.UniqueName) Then
+                                                    String.Equals(CellMeasure.Name, MyMeasure.Name) Then
                                                     CellValue = Me.GetData(RowIndex, NewColumn.Index)
                                                     If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                         Me.SetData(RowIndex, NewColumn.Index, _
@@ -927,7 +927,7 @@ Partial Public Class AdomdPivotTable
                                         If Me.Rows(RowIndex).UserData Is Nothing Then
                                             CellMeasure = Me.GetMeasureOfCell(RowIndex, ValueIndex)
                                             If Not CellMeasure Is Nothing AndAlso _
-                                                String.Equals(CellMeasure.UniqueName, MyMeasure.UniqueName) Then
+                                                String.Equals(CellMeasure.Name, MyMeasure.Name) Then
                                                 CellValue = Me.GetData(RowIndex, NewColumn.Index)
                                                 If Not CellValue Is Nothing Then
                                                     Total += CDbl(CellValue)
@@ -941,7 +941,7 @@ Partial Public Class AdomdPivotTable
                                             If Me.Rows(RowIndex).UserData Is Nothing Then
                                                 CellMeasure = Me.GetMeasureOfCell(RowIndex, ValueIndex)
                                                 If Not CellMeasure Is Nothing AndAlso _
-                                                    String.Equals(CellMeasure.UniqueName, MyMeasure.UniqueName) Then
+                                                    String.Equals(CellMeasure.Name, MyMeasure.Name) Then
                                                     CellValue = Me.GetData(RowIndex, NewColumn.Index)
                                                     If Not CellValue Is Nothing AndAlso CDbl(CellValue) <> 0 Then
                                                         Me.SetData(RowIndex, NewColumn.Index, _

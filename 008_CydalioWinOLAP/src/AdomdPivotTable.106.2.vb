@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable
             Exit Sub
         End If
 
-        parentHierarchy = CType(level.ParentHierarchy, Cydalio.Connectors.Olap.Hierarchy)
+        parentHierarchy = CType(level.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
 
         mie = New ToolStripMenuItem("Isolate")
 

@@ -94,7 +94,7 @@ Partial Public Class AdomdPivotTable
                                                 M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
                                                 ' Only cells holding the same measure, matched by
                                                 ' UniqueName, are counted.
-                                                If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                                If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                     oVal = Me.GetCell(RowIndex, ColIndex)
                                                     If Not (oVal Is Nothing) Then
                                                         cpt += 1
@@ -187,7 +187,7 @@ Partial Public Class AdomdPivotTable
 
                                             Else
                                                 M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
-                                                If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                                If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                     oVal = Me.GetCell(RowIndex, ColIndex)
                                                     If Not (oVal Is Nothing) Then
                                                         cpt += 1
@@ -275,7 +275,7 @@ Partial Public Class AdomdPivotTable
 
                                         Else
                                             M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
-                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                 oVal = Me.GetCell(RowIndex, ColIndex)
                                                 If Not (oVal Is Nothing) Then
                                                     cpt += 1
@@ -337,7 +337,7 @@ Partial Public Class AdomdPivotTable
 
                                         Else
                                             M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
-                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                 oVal = Me.GetCell(RowIndex, ColIndex)
                                                 If Not (oVal Is Nothing) Then
                                                     cpt += 1
@@ -402,7 +402,7 @@ Partial Public Class AdomdPivotTable
 
                                         Else
                                             M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
-                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                 oVal = Me.GetCell(RowIndex, ColIndex)
                                                 If Not (oVal Is Nothing) Then
                                                     cpt += 1
@@ -477,7 +477,7 @@ Partial Public Class AdomdPivotTable
 
                                         Else
                                             M2 = CType(Me(RowIndex, ColIndex), PivotMeasure)
-                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.UniqueName, M2.UniqueName) Then
+                                            If Not (M2 Is Nothing) AndAlso String.Equals(M.Name, M2.Name) Then
                                                 oVal = Me.GetCell(RowIndex, ColIndex)
                                                 If Not (oVal Is Nothing) Then
                                                     cpt += 1

@@ -88,7 +88,7 @@ Partial Public Class AdomdPivotTable
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
                                         ' String.Equals with two strings compares ordinally,
                                         ' so UniqueName must match exactly, including case.
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(rowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 count += 1
@@ -101,14 +101,14 @@ Partial Public Class AdomdPivotTable
                                 ' there are sparkline measures, or none at all.
                                 If count <= 0 Then Continue For
                                 Dim spd As New SparkLineData()
-                                spd.UniqueName = measure.UniqueName
+                                spd.UniqueName = measure.Name
                                 spd.Resize(count)
                                 Dim values As Array = spd.Data
                                 Dim index As Integer = 0
                                 For colIndex As Integer = I To Me.Cols.Count - 1
                                     If Not Me.Cols(colIndex).UserData Is Nothing Then Continue For
                                     Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
-                                    If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                    If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                         Dim value As Object = Me.GetData(rowIndex, colIndex)
                                         If Not value Is Nothing Then
                                             ' CDbl throws on a non-null value it cannot convert,
@@ -196,7 +196,7 @@ Partial Public Class AdomdPivotTable
                                 For colIndex As Integer = I To Me.Cols.Count - 1
                                     If Me.Cols(colIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(rowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 count += 1
@@ -206,14 +206,14 @@ Partial Public Class AdomdPivotTable
                                 Next
                                 If count <= 0 Then Continue For
                                 Dim spd As New SparkLineData()
-                                spd.UniqueName = measure.UniqueName
+                                spd.UniqueName = measure.Name
                                 spd.Resize(count)
                                 Dim values As Array = spd.Data
                                 Dim index As Integer = 0
                                 For colIndex As Integer = I To Me.Cols.Count - 1
                                     If Not Me.Cols(colIndex).UserData Is Nothing Then Continue For
                                     Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
-                                    If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                    If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                         Dim value As Object = Me.GetData(rowIndex, colIndex)
                                         If Not value Is Nothing Then
                                             values.SetValue(0, index)
@@ -463,7 +463,7 @@ Partial Public Class AdomdPivotTable
                                 For dataRowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(dataRowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(dataRowIndex, colIndex)
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(dataRowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 count += 1
@@ -475,14 +475,14 @@ Partial Public Class AdomdPivotTable
                                 ' of datas.
                                 If count <= 0 Then Continue For
                                 Dim spd As New SparkLineData()
-                                spd.UniqueName = measure.UniqueName
+                                spd.UniqueName = measure.Name
                                 spd.Resize(count)
                                 Dim values As Array = spd.Data
                                 Dim index As Integer = 0
                                 For dataRowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(dataRowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(dataRowIndex, colIndex)
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(dataRowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 values.SetValue(0, index)
@@ -562,7 +562,7 @@ Partial Public Class AdomdPivotTable
                                 For dataRowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(dataRowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(dataRowIndex, colIndex)
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(dataRowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 count += 1
@@ -572,14 +572,14 @@ Partial Public Class AdomdPivotTable
                                 Next
                                 If count <= 0 Then Continue For
                                 Dim spd As New SparkLineData()
-                                spd.UniqueName = measure.UniqueName
+                                spd.UniqueName = measure.Name
                                 spd.Resize(count)
                                 Dim values As Array = spd.Data
                                 Dim index As Integer = 0
                                 For dataRowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(dataRowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(dataRowIndex, colIndex)
-                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.UniqueName, cellMeasure.UniqueName) Then
+                                        If Not cellMeasure Is Nothing AndAlso String.Equals(measure.Name, cellMeasure.Name) Then
                                             Dim value As Object = Me.GetData(dataRowIndex, colIndex)
                                             If Not value Is Nothing Then
                                                 values.SetValue(0, index)

@@ -116,7 +116,7 @@ Partial Public Class AdomdPivotTable
                             oTuple.LevelName = "[Measures].[MeasuresLevel]" Then
 
                             oPivotMeasure = New PivotMeasure
-                            oPivotMeasure.UniqueName = oTuple.UniqueName
+                            oPivotMeasure.Name = oTuple.UniqueName
                             oPivotMeasure.Caption = oTuple.Caption
                             sm.Measures.Add(oPivotMeasure)
                         End If
@@ -151,7 +151,7 @@ Partial Public Class AdomdPivotTable
                             If oPivotMeasure Is Nothing AndAlso oTuple.LevelName = "[MeasuresLevel]" OrElse
                                 oTuple.LevelName = "[Measures].[MeasuresLevel]" Then
                                 oPivotMeasure = New PivotMeasure
-                                oPivotMeasure.UniqueName = oTuple.UniqueName
+                                oPivotMeasure.Name = oTuple.UniqueName
                                 oPivotMeasure.Caption = oTuple.Caption
                                 sm.Measures.Add(oPivotMeasure)
                             End If
@@ -174,7 +174,7 @@ Partial Public Class AdomdPivotTable
                                 oTuple.UniqueName.StartsWith("[Measures]") Then
 
                                 oPivotMeasure = New PivotMeasure
-                                oPivotMeasure.UniqueName = oTuple.UniqueName
+                                oPivotMeasure.Name = oTuple.UniqueName
                                 oPivotMeasure.Caption = oTuple.Caption
                                 sm.Measures.Add(oPivotMeasure)
                             End If
@@ -335,7 +335,7 @@ Partial Public Class AdomdPivotTable
                     For Each ph In pa.Hierarchies
                         sh = New StaticHierarchy
                         sh.CP = CStr(ph.Hierarchy.Caption)
-                        sh.DN = CStr(ph.Hierarchy.ParentDimension.UniqueName)
+                        sh.DN = CStr(ph.Hierarchy.Dimension.UniqueName)
                         sh.UN = CStr(ph.UniqueName)
 
                         If ph.Levels.Count > 0 Then

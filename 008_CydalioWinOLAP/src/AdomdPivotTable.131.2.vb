@@ -95,7 +95,7 @@ Partial Public Class AdomdPivotTable
                         ' and the member's level exist on the member's axis. Otherwise the
                         ' fallback further down adds it through the axis.
                         Dim FieldMember As PivotMember = CType(MyObject, PivotMember)
-                        Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                        Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                         Dim FieldHierarchyObject As ParserHierarchy = Nothing
                         Dim PivotFieldHierarchy As PivotHierarchy = Nothing
                         Select Case FieldMember.AxisIndex
@@ -479,7 +479,7 @@ Partial Public Class AdomdPivotTable
                         Dim FieldMember As PivotMember = CType(MyObject, PivotMember)
                         If FieldMember.Source IsNot Nothing Then
                             If FieldMember.Source.GetType Is GetType(Level) Then
-                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                 Select Case FieldMember.AxisIndex
                                     Case PivotAxisIndex.COLUMNS
@@ -528,7 +528,7 @@ Partial Public Class AdomdPivotTable
                         Dim FieldMember As PivotMember = CType(MyObject, PivotMember)
                         If FieldMember.Source IsNot Nothing Then
                             If FieldMember.Source.GetType Is GetType(Level) Then
-                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                 Select Case FieldMember.AxisIndex
                                     Case PivotAxisIndex.COLUMNS
@@ -654,7 +654,7 @@ Partial Public Class AdomdPivotTable
                         Dim FieldMember As PivotMember = CType(MyObject, PivotMember)
                         If FieldMember.Source IsNot Nothing Then
                             If FieldMember.Source.GetType Is GetType(Level) Then
-                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                 Select Case FieldMember.AxisIndex
                                     Case PivotAxisIndex.COLUMNS
@@ -703,7 +703,7 @@ Partial Public Class AdomdPivotTable
                         Dim FieldMember As PivotMember = CType(MyObject, PivotMember)
                         If FieldMember.Source IsNot Nothing Then
                             If FieldMember.Source.GetType Is GetType(Level) Then
-                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                 Select Case FieldMember.AxisIndex
                                     Case PivotAxisIndex.ROWS
@@ -752,7 +752,7 @@ Partial Public Class AdomdPivotTable
                             If FieldMember.Source.GetType Is GetType(AdomdClient.Member) Then
                                 Dim SourceMember As AdomdClient.Member = CType(FieldMember.Source, AdomdClient.Member)
                                 Dim SourceLevel As Level = AdomdHelper.GetParentLevel(CurrentCube, SourceMember)
-                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.ParentHierarchy, Hierarchy)
+                                Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 ' SourcePivotMember carries the source member's own cube level. It
                                 ' is only shown in the branch where the layout level is exactly
                                 ' one level above the deepest layout level.

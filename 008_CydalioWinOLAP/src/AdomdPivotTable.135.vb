@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable
         If fParentLevel Is Nothing Then
             Exit Sub
         End If
-        fParentHierarchy = CType(fParentLevel.ParentHierarchy, Connectors.Olap.Hierarchy)
+        fParentHierarchy = CType(fParentLevel.Hierarchy, Connectors.Olap.Hierarchy)
 
         'Isolate
         menuItem = New ToolStripMenuItem("")

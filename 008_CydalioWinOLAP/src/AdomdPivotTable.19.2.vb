@@ -106,8 +106,8 @@ Partial Public Class AdomdPivotTable
                         PivotMeasure = Me.PivotMeasures(0)
                         ' The measure's own style, keyed by its UniqueName, is used only when the
                         ' grid defines one.
-                        If Not _Grid.Styles(PivotMeasure.UniqueName) Is Nothing Then
-                            cellStyleData = CType(_Grid.Styles(PivotMeasure.UniqueName), CellStyle)
+                        If Not _Grid.Styles(PivotMeasure.Name) Is Nothing Then
+                            cellStyleData = CType(_Grid.Styles(PivotMeasure.Name), CellStyle)
                         End If
 
                         For x As Integer = 0 To Me.RowHeaderRowCount - 1

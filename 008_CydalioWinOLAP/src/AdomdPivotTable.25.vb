@@ -105,7 +105,7 @@ Partial Public Class AdomdPivotTable
                     If Not Test Then
                         ' Only cells of the chosen measure count. Unique names are compared
                         ' ordinally, so case matters.
-                        Test = Not String.Equals(MyCellMeasure.UniqueName, MyPivotMeasure.UniqueName)
+                        Test = Not String.Equals(MyCellMeasure.Name, MyPivotMeasure.Name)
                         If Not Test Then
                             MyCell = Nothing
                             ' This is an exact type test, so objects derived from Cell are not

@@ -32,14 +32,14 @@ Partial Public Class AdomdPivotTable
             For C As Integer = LayoutColumn To Me.Cols.Count - 1
                 For R As Integer = LayoutRow To Me.Rows.Count - 1
                     M = CType(Me.GetUserData(R, C), Cydalio.Olap.Data.PivotMeasure)
-                    If M IsNot Nothing AndAlso String.Equals(M.UniqueName, Measure.UniqueName) Then
+                    If M IsNot Nothing AndAlso String.Equals(M.Name, Measure.Name) Then
                         ' Only cells still styled "SegmentStyle" are reset; other custom styles
                         ' are kept.
                         If Me.GetCellStyle(R, C) IsNot Nothing AndAlso String.Equals(Me.GetCellStyle(R, C).Name, "SegmentStyle") Then
                             ' A style stored under the measure's UniqueName takes precedence over
                             ' the shared DataStyle, which may be Nothing.
-                            If Not String.IsNullOrEmpty(M.Name) AndAlso Me.CustomProperties(M.UniqueName) IsNot Nothing Then
-                                Me.SetCellStyle(R, C, Me.CustomProperties(M.UniqueName))
+                            If Not String.IsNullOrEmpty(M.Name) AndAlso Me.CustomProperties(M.Name) IsNot Nothing Then
+                                Me.SetCellStyle(R, C, Me.CustomProperties(M.Name))
                             Else
                                 Me.SetCellStyle(R, C, DataStyle)
                             End If

@@ -226,7 +226,7 @@ Partial Public Class AdomdPivotTable
                         tempMeasure = Me.GetMeasureAtPosition(tempStartRow, tempColumn)
 
                         If Not tempMeasure Is Nothing Then
-                            If String.Equals(tempMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                            If String.Equals(tempMeasure.Name, MySourceMeasure.Name) Then
                                 tempColumnCount += 1
                             End If
                         End If
@@ -255,7 +255,7 @@ Partial Public Class AdomdPivotTable
                                         tempMeasure = Me.GetMeasureAtPosition(tempRow, tempColumn)
 
                                         If Not tempMeasure Is Nothing Then
-                                            If String.Equals(tempMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                                            If String.Equals(tempMeasure.Name, MySourceMeasure.Name) Then
                                                 columnIndex += 1
                                                 tempArray.SetValue(0, rowIndex, columnIndex)
 

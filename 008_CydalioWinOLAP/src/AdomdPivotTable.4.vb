@@ -87,7 +87,7 @@ Partial Public Class AdomdPivotTable
 				' Matching is by UniqueName, so only cells of the chosen measure are
 				' collected. Each one is first reset to DataStyle, which may be Nothing if the
 				' library lacks that entry.
-				If BasePivotMeasure IsNot Nothing AndAlso String.Equals(BasePivotMeasure.UniqueName, PivotMeasure.UniqueName) Then
+				If BasePivotMeasure IsNot Nothing AndAlso String.Equals(BasePivotMeasure.Name, PivotMeasure.Name) Then
 					Me.SetStyle(RowCounter, ColumnCounter, DataStyle)
 
 					PanelCell = New AdomdSegmentationCell(Segmentation, RowCounter, ColumnCounter)

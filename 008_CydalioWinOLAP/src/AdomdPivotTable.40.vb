@@ -398,7 +398,7 @@ Partial Public Class AdomdPivotTable
 						' the source measure. Measures are matched by UniqueName, not by
 						' reference.
 						mvarMeasure = CType(Me.GetMeasure(mvarFirstDataRow, mvarCol), PivotMeasure)
-						If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.UniqueName = MySourceMeasure.UniqueName Then
+						If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.Name = MySourceMeasure.Name Then
 							mvarColumnsCount = mvarColumnsCount + 1
 						End If
 					Next
@@ -429,7 +429,7 @@ Partial Public Class AdomdPivotTable
 										' second, fourth and sixth data columns become points
 										' 1, 2 and 3. Category labels are built only for these
 										' columns.
-										If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.UniqueName = MySourceMeasure.UniqueName Then
+										If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.Name = MySourceMeasure.Name Then
 
 											mvarPoint = mvarPoint + 1
 
@@ -549,7 +549,7 @@ Partial Public Class AdomdPivotTable
 					'We count the rows belonging to the source measure
 					For mvarRow As Integer = mvarFirstDataRow To Me.Rows.Count - 1
 						mvarMeasure = CType(Me.GetMeasure(mvarRow, mvarFirstDataColumn), PivotMeasure)
-						If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.UniqueName = MySourceMeasure.UniqueName Then
+						If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.Name = MySourceMeasure.Name Then
 							mvarRowsCount = mvarRowsCount + 1
 						End If
 					Next
@@ -581,7 +581,7 @@ Partial Public Class AdomdPivotTable
 
 										mvarMeasure = CType(Me.GetMeasure(mvarRow, mvarCol), PivotMeasure)
 
-										If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.UniqueName = MySourceMeasure.UniqueName Then
+										If Not (mvarMeasure Is Nothing) AndAlso mvarMeasure.Name = MySourceMeasure.Name Then
 
 											'The serie is counted on its first value of the source measure
 											If Not mvarIsSerieFound Then

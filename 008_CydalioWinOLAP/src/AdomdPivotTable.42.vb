@@ -255,7 +255,7 @@ Partial Public Class AdomdPivotTable
                     For col = FirstDataCol To Me.Cols.Count - 1
                         vMeasure = CType(Me.GetPivotMeasure(FirstDataRow, col), PivotMeasure)
                         ' Unique names are compared ordinally, so the match is case-sensitive.
-                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.Name, MySourceMeasure.Name) Then
                             PointCount += 1
                         End If
                     Next
@@ -276,7 +276,7 @@ Partial Public Class AdomdPivotTable
                                         ' points of the source measure stay packed from index
                                         ' 1.
                                         vMeasure = CType(Me.GetPivotMeasure(row, col), PivotMeasure)
-                                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.Name, MySourceMeasure.Name) Then
                                             PointIndex += 1
                                             GraphData.SetValue(0, SeriesIndex, PointIndex)
                                             If CellValue IsNot Nothing Then
@@ -347,7 +347,7 @@ Partial Public Class AdomdPivotTable
                     vMeasure = Nothing
                     For row = FirstDataRow To Me.Rows.Count - 1
                         vMeasure = CType(Me.GetPivotMeasure(row, FirstDataCol), PivotMeasure)
-                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.Name, MySourceMeasure.Name) Then
                             SeriesCount += 1
                         End If
                     Next
@@ -370,7 +370,7 @@ Partial Public Class AdomdPivotTable
                                     CellValue = Me(row, col)
                                     If CellValue IsNot Nothing Then
                                         vMeasure = CType(Me.GetPivotMeasure(row, col), PivotMeasure)
-                                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                                        If vMeasure IsNot Nothing AndAlso String.Equals(vMeasure.Name, MySourceMeasure.Name) Then
                                             If Not IsSourceMeasureFound Then
                                                 IsSourceMeasureFound = True
                                                 ' The series index is raised once per row, at its

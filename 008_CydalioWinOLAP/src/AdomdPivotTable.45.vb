@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
             ' makes each one count at most once.
             For Each pivMeas In MyPrimaryMeasures
                 For Each pivMeas1 In Me.PivotMeasures
-                    If pivMeas.UniqueName = pivMeas1.UniqueName Then
+                    If pivMeas.Name = pivMeas1.Name Then
                         cnt += 1
                         Exit For
                     End If
@@ -101,7 +101,7 @@ Partial Public Class AdomdPivotTable
                     'Creation des Measures
                     For Each pivMeas1 In MyPrimaryMeasures
                         For Each pivMeas In Me.PivotMeasures
-                            If pivMeas1.UniqueName = pivMeas.UniqueName Then
+                            If pivMeas1.Name = pivMeas.Name Then
                                 rngMeasures.Add(New RangeMeasure(pivMeas))
                             End If
                         Next pivMeas
@@ -311,7 +311,7 @@ Partial Public Class AdomdPivotTable
                 cnt = 0
                 For Each pivMeas In MySecondaryMeasures
                     For Each pivMeas1 In Me.PivotMeasures
-                        If pivMeas.UniqueName = pivMeas1.UniqueName Then
+                        If pivMeas.Name = pivMeas1.Name Then
                             cnt += 1
                             Exit For
                         End If
@@ -338,7 +338,7 @@ Partial Public Class AdomdPivotTable
                         'Creation des Measures
                         For Each pivMeas1 In MySecondaryMeasures
                             For Each pivMeas In Me.PivotMeasures
-                                If pivMeas1.UniqueName = pivMeas.UniqueName Then
+                                If pivMeas1.Name = pivMeas.Name Then
                                     rngMeasures.Add(New RangeMeasure(pivMeas))
                                 End If
                             Next pivMeas

@@ -210,7 +210,7 @@ Partial Public Class AdomdPivotTable
                                 If Me.PivotMeasures.Count > 0 Then vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
-                                    vPivotMeasure.UniqueName = mbr.UniqueName
+                                    vPivotMeasure.Name = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
                                     Me.PivotMeasures.Add(vPivotMeasure)
                                 End If
@@ -376,7 +376,7 @@ Partial Public Class AdomdPivotTable
                                 If Me.PivotMeasures.Count > 0 Then vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
-                                    vPivotMeasure.UniqueName = mbr.UniqueName
+                                    vPivotMeasure.Name = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
                                     Me.PivotMeasures.Add(vPivotMeasure)
                                 End If
@@ -466,7 +466,7 @@ Partial Public Class AdomdPivotTable
                                 End If
                                 If vPivotMeasure Is Nothing Then
                                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
-                                    vPivotMeasure.UniqueName = mbr.UniqueName
+                                    vPivotMeasure.Name = mbr.UniqueName
                                     vPivotMeasure.Caption = mbr.Caption
                                     Me.PivotMeasures.Add(vPivotMeasure)
                                     ' When the refresh filter is itself this measure, it may be
@@ -501,7 +501,7 @@ Partial Public Class AdomdPivotTable
                 If Me.Cube.DefaultMeasure Is Nothing = False Then
                     vPivotMeasure = New PivotMeasure(CType(Me.Cube, Connectors.Olap.Cube))
                     With Me.Cube.DefaultMeasure
-                        vPivotMeasure.UniqueName = .UniqueName
+                        vPivotMeasure.Name = .UniqueName
                         vPivotMeasure.Caption = .Caption
                     End With
                     Me.PivotMeasures.Add(vPivotMeasure)
@@ -516,7 +516,7 @@ Partial Public Class AdomdPivotTable
                 If MyRebuild Then
                     If vCubeMeasures Is Nothing = False AndAlso vCubeMeasures.Count > 0 Then
                         For Each vPivotMeasure In Me.PivotMeasures
-                            vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.UniqueName), Connectors.Olap.Measure)
+                            vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.Name), Connectors.Olap.Measure)
                             If vMeasure Is Nothing = False AndAlso Not String.IsNullOrEmpty(vMeasure.FormatString) Then
                                 vPivotMeasure.FormatString = vMeasure.FormatString
                             End If
@@ -525,7 +525,7 @@ Partial Public Class AdomdPivotTable
                 Else
                     If vCubeMeasures Is Nothing = False AndAlso vCubeMeasures.Count > 0 Then
                         For Each vPivotMeasure In Me.PivotMeasures
-                            vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.UniqueName), Connectors.Olap.Measure)
+                            vMeasure = CType(vCubeMeasures.Item(vPivotMeasure.Name), Connectors.Olap.Measure)
                             If vMeasure Is Nothing = False AndAlso Not String.IsNullOrEmpty(vMeasure.FormatString) Then
                                 vPivotMeasure.FormatString = vMeasure.FormatString
                             End If

@@ -32,7 +32,7 @@ Partial Public Class AdomdPivotTable
             ' more than once in the saved list.
             For Each MyMeasure As PivotMeasure In MyPrimaryMeasures
                 For Each SavedMeasure As PivotMeasure In MySavedGraphedMeasures
-                    If String.Equals(MyMeasure.UniqueName, SavedMeasure.UniqueName) Then
+                    If String.Equals(MyMeasure.Name, SavedMeasure.Name) Then
                         MyMatchCount += 1
                         Exit For
                     End If
@@ -55,7 +55,7 @@ Partial Public Class AdomdPivotTable
             Dim MyRangeRow As RangeRow
             For Each MyMeasure As PivotMeasure In MyPrimaryMeasures
                 For Each SavedMeasure As PivotMeasure In MySavedGraphedMeasures
-                    If String.Equals(MyMeasure.UniqueName, SavedMeasure.UniqueName) Then
+                    If String.Equals(MyMeasure.Name, SavedMeasure.Name) Then
                         MyMeasureSet.Add(New RangeMeasure(SavedMeasure))
                     End If
                 Next
@@ -245,7 +245,7 @@ Partial Public Class AdomdPivotTable
                 Dim MyMatchCount As Integer = 0
                 For Each MyMeasure As PivotMeasure In MySecondaryMeasures
                     For Each SavedMeasure As PivotMeasure In MySavedGraphedMeasures
-                        If String.Equals(MyMeasure.UniqueName, SavedMeasure.UniqueName) Then
+                        If String.Equals(MyMeasure.Name, SavedMeasure.Name) Then
                             MyMatchCount += 1
                             Exit For
                         End If
@@ -261,7 +261,7 @@ Partial Public Class AdomdPivotTable
                 Dim MyRangeRow As RangeRow
                 For Each MyMeasure As PivotMeasure In MySecondaryMeasures
                     For Each SavedMeasure As PivotMeasure In MySavedGraphedMeasures
-                        If String.Equals(MyMeasure.UniqueName, SavedMeasure.UniqueName) Then
+                        If String.Equals(MyMeasure.Name, SavedMeasure.Name) Then
                             MyMeasureSet.Add(New RangeMeasure(SavedMeasure))
                         End If
                     Next

@@ -43,7 +43,7 @@ Partial Public Class AdomdPivotTable
                         ' Names are joined with "|" and a separator is added only after the
                         ' first entry, so two measures give "[A]|[B]".
                         If Not String.IsNullOrEmpty(graph.MeasureUniqueNames) Then graph.MeasureUniqueNames &= "|"
-                        graph.MeasureUniqueNames &= M.UniqueName
+                        graph.MeasureUniqueNames &= M.Name
                         If Not String.IsNullOrEmpty(graph.PrimaryMeasureNames) Then graph.PrimaryMeasureNames &= "|"
                         graph.PrimaryMeasureNames &= M.Name
                     Next
@@ -57,7 +57,7 @@ Partial Public Class AdomdPivotTable
                         ' primary ones, so MeasureUniqueNames lists all primary measures
                         ' first.
                         If Not String.IsNullOrEmpty(graph.MeasureUniqueNames) Then graph.MeasureUniqueNames &= "|"
-                        graph.MeasureUniqueNames &= M.UniqueName
+                        graph.MeasureUniqueNames &= M.Name
                         If Not String.IsNullOrEmpty(graph.SecondaryMeasureNames) Then graph.SecondaryMeasureNames &= "|"
                         graph.SecondaryMeasureNames &= M.Name
                     Next
@@ -77,7 +77,7 @@ Partial Public Class AdomdPivotTable
                 For Each M As PivotMeasure In MyPrimaryMeasures
                     Measures2.Add(M.Name)
                     If Not String.IsNullOrEmpty(graph2.MeasureUniqueNames) Then graph2.MeasureUniqueNames &= "|"
-                    graph2.MeasureUniqueNames &= M.UniqueName
+                    graph2.MeasureUniqueNames &= M.Name
                     If Not String.IsNullOrEmpty(graph2.PrimaryMeasureNames) Then graph2.PrimaryMeasureNames &= "|"
                     graph2.PrimaryMeasureNames &= M.Name
                 Next

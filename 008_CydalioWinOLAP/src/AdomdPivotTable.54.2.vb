@@ -187,7 +187,7 @@ Partial Public Class AdomdPivotTable
                     ' rd:TypeName is designer metadata only. System.Object is used because the
                     ' value type of a measure is not known here.
                     .WriteElementString("rd:TypeName", "System.Object")
-                    .WriteElementString("DataField", measure.UniqueName)
+                    .WriteElementString("DataField", measure.Name)
                     .WriteEndElement()
                 Next
             End If

@@ -43,7 +43,7 @@ Partial Public Class AdomdPivotTable
                         ' axis, so the check at the end skips the query.
                         SelectedMDX = Nothing
 
-                        Select Case SelectedHierarchy.ParentDimension.Name
+                        Select Case SelectedHierarchy.Dimension.Name
                             ' Measures are drilled down through the table's own row and column
                             ' calls rather than through an axis parser.
                             Case "Measures"

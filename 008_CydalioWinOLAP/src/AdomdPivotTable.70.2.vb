@@ -220,16 +220,16 @@ GetNextAncestor:
                                         ParserHierarchy = Me.QueryAxes.ColumnAxis.AxisHierarchies.GetAxisHierarchy(RequestedMember.ParentHierarchy.GetFullyQualifiedName)
                                         ' The member sits at ThisMember's level and expands down
                                         ' to LastMember's level in a single query.
-                                        ThisPivotMember = New PivotMember(ThisMember.GetFullyQualifiedName, ThisMember.MemberCaption, ThisAxisIndex, ThisMember.ParentLevel)
-                                        ThisPivotMember.ExpandToLevel = LastMember.ParentLevel
+                                        ThisPivotMember = New PivotMember(ThisMember.GetFullyQualifiedName, ThisMember.MemberCaption, ThisAxisIndex, ThisMember.Level)
+                                        ThisPivotMember.ExpandToLevel = LastMember.Level
                                         ParserHierarchy.AddMember(ThisPivotMember, False)
                                         Me.QueryAxes.ColumnAxis.Update(ThisAxisIndex, False)
                                         sql = Me.mvarParserBuilder.SQL
 
                                     Case PivotAxisIndex.Rows
                                         ParserHierarchy = Me.QueryAxes.RowAxis.AxisHierarchies.GetAxisHierarchy(RequestedMember.ParentHierarchy.GetFullyQualifiedName)
-                                        ThisPivotMember = New PivotMember(ThisMember.GetFullyQualifiedName, ThisMember.MemberCaption, ThisAxisIndex, ThisMember.ParentLevel)
-                                        ThisPivotMember.ExpandToLevel = LastMember.ParentLevel
+                                        ThisPivotMember = New PivotMember(ThisMember.GetFullyQualifiedName, ThisMember.MemberCaption, ThisAxisIndex, ThisMember.Level)
+                                        ThisPivotMember.ExpandToLevel = LastMember.Level
                                         ParserHierarchy.AddMember(ThisPivotMember, False)
                                         Me.QueryAxes.RowAxis.Update(ThisAxisIndex, False)
                                         sql = Me.mvarParserBuilder.SQL
@@ -260,14 +260,14 @@ GetNextAncestor:
                                         Case PivotAxisIndex.Columns
 
                                             ParserHierarchy = Me.QueryAxes.ColumnAxis.AxisHierarchies.GetAxisHierarchy(RequestedMember.ParentHierarchy.GetFullyQualifiedName)
-                                            ParserHierarchy.InsertMember(New PivotMember(RequestedAncestors.Item(i).GetFullyQualifiedName, RequestedAncestors.Item(i).MemberCaption, ThisAxisIndex, RequestedAncestors.Item(i).ParentLevel), False)
+                                            ParserHierarchy.InsertMember(New PivotMember(RequestedAncestors.Item(i).GetFullyQualifiedName, RequestedAncestors.Item(i).MemberCaption, ThisAxisIndex, RequestedAncestors.Item(i).Level), False)
                                             Me.QueryAxes.ColumnAxis.Update(ThisAxisIndex, False)
                                             sql = Me.mvarParserBuilder.SQL
 
                                         Case PivotAxisIndex.Rows
 
                                             ParserHierarchy = Me.QueryAxes.RowAxis.AxisHierarchies.GetAxisHierarchy(RequestedMember.ParentHierarchy.GetFullyQualifiedName)
-                                            ParserHierarchy.InsertMember(New PivotMember(RequestedAncestors.Item(i).GetFullyQualifiedName, RequestedAncestors.Item(i).MemberCaption, ThisAxisIndex, RequestedAncestors.Item(i).ParentLevel), False)
+                                            ParserHierarchy.InsertMember(New PivotMember(RequestedAncestors.Item(i).GetFullyQualifiedName, RequestedAncestors.Item(i).MemberCaption, ThisAxisIndex, RequestedAncestors.Item(i).Level), False)
                                             Me.QueryAxes.RowAxis.Update(ThisAxisIndex, False)
                                             sql = Me.mvarParserBuilder.SQL
 

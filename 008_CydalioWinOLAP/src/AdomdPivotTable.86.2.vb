@@ -81,7 +81,7 @@ Partial Public Class AdomdPivotTable
                                     For ColCounter As Integer = FirstDataCol To Me.Cols.Count - 1
                                         If Me.Cols(ColCounter).UserData Is Nothing Then
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 ' CDbl throws InvalidCastException when a cell holds
                                                 ' text that cannot be converted, so the matching
@@ -111,7 +111,7 @@ Partial Public Class AdomdPivotTable
                                         For ColCounter As Integer = FirstDataCol To Me.Cols.Count - 1
                                             If Me.Cols(ColCounter).UserData IsNot Nothing Then Continue For
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 If CellValue IsNot Nothing AndAlso SmallestValue = CDbl(CellValue) Then
                                                     Me.AddCellStyle(RowCounter, ColCounter, MinStyle)
@@ -213,7 +213,7 @@ Partial Public Class AdomdPivotTable
                                     For ColCounter As Integer = FirstDataCol To Me.Cols.Count - 1
                                         If Me.Cols(ColCounter).UserData Is Nothing Then
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 If CellValue IsNot Nothing AndAlso SmallestValue > CDbl(CellValue) Then
                                                     SmallestValue = CDbl(CellValue)
@@ -231,7 +231,7 @@ Partial Public Class AdomdPivotTable
                                         For ColCounter As Integer = FirstDataCol To Me.Cols.Count - 1
                                             If Me.Cols(ColCounter).UserData IsNot Nothing Then Continue For
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 If CellValue IsNot Nothing AndAlso SmallestValue = CDbl(CellValue) Then
                                                     Me.AddCellStyle(RowCounter, ColCounter, MinStyle)
@@ -436,7 +436,7 @@ Partial Public Class AdomdPivotTable
                                     For RowCounter As Integer = FirstDataRow To Me.Rows.Count - 1
                                         If Me.Rows(RowCounter).UserData IsNot Nothing Then Continue For
                                         Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                        If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                        If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                             Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                             If CellValue IsNot Nothing AndAlso SmallestValue > CDbl(CellValue) Then
                                                 SmallestValue = CDbl(CellValue)
@@ -456,7 +456,7 @@ Partial Public Class AdomdPivotTable
                                         For RowCounter As Integer = FirstDataRow To Me.Rows.Count - 1
                                             If Me.Rows(RowCounter).UserData IsNot Nothing Then Continue For
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 If CellValue IsNot Nothing AndAlso SmallestValue = CDbl(CellValue) Then
                                                     Me.AddCellStyle(RowCounter, ColCounter, MinStyle)
@@ -536,7 +536,7 @@ Partial Public Class AdomdPivotTable
                                     For RowCounter As Integer = FirstDataRow To Me.Rows.Count - 1
                                         If Me.Rows(RowCounter).UserData IsNot Nothing Then Continue For
                                         Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                        If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                        If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                             Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                             If CellValue IsNot Nothing AndAlso SmallestValue > CDbl(CellValue) Then
                                                 SmallestValue = CDbl(CellValue)
@@ -553,7 +553,7 @@ Partial Public Class AdomdPivotTable
                                         For RowCounter As Integer = FirstDataRow To Me.Rows.Count - 1
                                             If Me.Rows(RowCounter).UserData IsNot Nothing Then Continue For
                                             Dim CellMeasure As PivotMeasure = CType(Me.GetMeasureValues(RowCounter, ColCounter), PivotMeasure)
-                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.UniqueName.Equals(CellMeasure.UniqueName) Then
+                                            If CellMeasure IsNot Nothing AndAlso CurrentMeasure.Name.Equals(CellMeasure.Name) Then
                                                 Dim CellValue As Object = Me.GetData(RowCounter, ColCounter)
                                                 If CellValue IsNot Nothing AndAlso SmallestValue = CDbl(CellValue) Then
                                                     Me.AddCellStyle(RowCounter, ColCounter, MinStyle)

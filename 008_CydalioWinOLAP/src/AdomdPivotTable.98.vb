@@ -102,7 +102,7 @@ Partial Public Class AdomdPivotTable
                                         ' Only cells whose measure has the same UniqueName
                                         ' count, so each average column holds one measure's
                                         ' values.
-                                        If oMeasure IsNot Nothing AndAlso myM.UniqueName = oMeasure.UniqueName Then
+                                        If oMeasure IsNot Nothing AndAlso myM.Name = oMeasure.Name Then
                                             oMeasureObj = Me.Item(lRow, iCurrentCol)
                                             ' A Nothing or zero cell adds nothing to the sum,
                                             ' but the count below still goes up. Empty cells
@@ -228,7 +228,7 @@ Partial Public Class AdomdPivotTable
                                 For iCurrentCol = iDataCol To Me.Cols.Count - 1
                                     If Me.Cols(iCurrentCol).UserData Is Nothing Then
                                         oMeasure = Me.MeasureAt(lRow, iCurrentCol)
-                                        If oMeasure IsNot Nothing AndAlso myM.UniqueName = oMeasure.UniqueName Then
+                                        If oMeasure IsNot Nothing AndAlso myM.Name = oMeasure.Name Then
                                             oMeasureObj = Me.Item(lRow, iCurrentCol)
                                             If oMeasureObj IsNot Nothing AndAlso CDbl(oMeasureObj) <> 0 Then
                                                 dSum += CDbl(oMeasureObj)
@@ -509,7 +509,7 @@ Partial Public Class AdomdPivotTable
                                         oMeasure = Me.MeasureAt(iSumRow, iCurrentCol)
                                         ' Only rows whose measure matches this row's measure
                                         ' by UniqueName add to the sum and count.
-                                        If oMeasure IsNot Nothing AndAlso myM.UniqueName = oMeasure.UniqueName Then
+                                        If oMeasure IsNot Nothing AndAlso myM.Name = oMeasure.Name Then
                                             oMeasureObj = Me.Item(iSumRow, iCurrentCol)
                                             If oMeasureObj IsNot Nothing AndAlso CDbl(oMeasureObj) <> 0 Then
                                                 dSum += CDbl(oMeasureObj)
@@ -607,7 +607,7 @@ Partial Public Class AdomdPivotTable
                                 For iSumRow = iDataRow To Me.Rows.Count - 1
                                     If Me.Rows(iSumRow).UserData Is Nothing Then
                                         oMeasure = Me.MeasureAt(iSumRow, iCurrentCol)
-                                        If oMeasure IsNot Nothing AndAlso myM.UniqueName = oMeasure.UniqueName Then
+                                        If oMeasure IsNot Nothing AndAlso myM.Name = oMeasure.Name Then
                                             oMeasureObj = Me.Item(iSumRow, iCurrentCol)
                                             If oMeasureObj IsNot Nothing AndAlso CDbl(oMeasureObj) <> 0 Then
                                                 dSum += CDbl(oMeasureObj)

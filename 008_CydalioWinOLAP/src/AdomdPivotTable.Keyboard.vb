@@ -51,7 +51,7 @@ Partial Public Class AdomdPivotTable
                         CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Hierarchy)
 
                     Case CurrentObject.GetType Is GetType(Connectors.Olap.Level)
-                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Level).ParentHierarchy
+                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Level).Hierarchy
 
                     Case CurrentObject.GetType Is GetType(Connectors.Olap.Member)
                         CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Member).ParentHierarchy

@@ -146,7 +146,7 @@ Partial Public Class AdomdPivotTable
 
             ' Set measures of graph
             Dim uniqueNames As New CVStrings
-            uniqueNames.Add(MyPivotMeasure.UniqueName)
+            uniqueNames.Add(MyPivotMeasure.Name)
             ' The measure list is keyed by the full type name of PivotMeasures with String
             ' elements, and holds exactly one unique name.
             MyAdomdPivotGraph3D.DataSource(GetType(Cydalio.Olap.Data.PivotMeasures).ToString, GetType(String)) = uniqueNames

@@ -83,7 +83,7 @@ Partial Public Class AdomdPivotTable
                                             ' Cells are matched by UniqueName. When several
                                             ' measures alternate across the columns, each Max
                                             ' column therefore looks only at its own measure.
-                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                 Dim val As Object = Me.GetData(r, c)
                                                 If val IsNot Nothing AndAlso MaxValue < CDbl(val) Then
                                                     MaxValue = CDbl(val)
@@ -105,7 +105,7 @@ Partial Public Class AdomdPivotTable
                                         For c As Integer = nColumnStart To Me.Cols.Count - 1
                                             If Me.Cols(c).UserData Is Nothing Then
                                                 Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                     Dim val As Object = Me.GetData(r, c)
                                                     If val IsNot Nothing AndAlso MaxValue = CDbl(val) Then
                                                         Me.SetCellStyle(r, c, MaxStyle)
@@ -217,7 +217,7 @@ Partial Public Class AdomdPivotTable
                                     For c As Integer = nColumnStart To Me.Cols.Count - 1
                                         If Me.Cols(c).UserData Is Nothing Then
                                             Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                 Dim val As Object = Me.GetData(r, c)
                                                 If val IsNot Nothing AndAlso MaxValue < CDbl(val) Then
                                                     MaxValue = CDbl(val)
@@ -237,7 +237,7 @@ Partial Public Class AdomdPivotTable
                                         For c As Integer = nColumnStart To Me.Cols.Count - 1
                                             If Me.Cols(c).UserData Is Nothing Then
                                                 Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                     Dim val As Object = Me.GetData(r, c)
                                                     If val IsNot Nothing AndAlso MaxValue = CDbl(val) Then
                                                         Me.SetCellStyle(r, c, MaxStyle)
@@ -482,7 +482,7 @@ Partial Public Class AdomdPivotTable
                                             ' Cells are matched by UniqueName. When several
                                             ' measures alternate down the rows, each Max row
                                             ' therefore looks only at its own measure.
-                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                 Dim val As Object = Me.GetData(r, c)
                                                 If val IsNot Nothing AndAlso MaxValue < CDbl(val) Then
                                                     MaxValue = CDbl(val)
@@ -505,7 +505,7 @@ Partial Public Class AdomdPivotTable
                                         For r As Integer = nRowStart To Me.Rows.Count - 1
                                             If Me.Rows(r).UserData Is Nothing Then
                                                 Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                     Dim val As Object = Me.GetData(r, c)
                                                     If val IsNot Nothing AndAlso MaxValue = CDbl(val) Then
                                                         Me.SetCellStyle(r, c, MaxStyle)
@@ -603,7 +603,7 @@ Partial Public Class AdomdPivotTable
                                     For r As Integer = nRowStart To Me.Rows.Count - 1
                                         If Me.Rows(r).UserData Is Nothing Then
                                             Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                            If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                 Dim val As Object = Me.GetData(r, c)
                                                 If val IsNot Nothing AndAlso MaxValue < CDbl(val) Then
                                                     MaxValue = CDbl(val)
@@ -623,7 +623,7 @@ Partial Public Class AdomdPivotTable
                                         For r As Integer = nRowStart To Me.Rows.Count - 1
                                             If Me.Rows(r).UserData Is Nothing Then
                                                 Dim oCellMeasure As PivotMeasure = Me.GetMeasure(r, c)
-                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.UniqueName, oCellMeasure.UniqueName) Then
+                                                If oCellMeasure IsNot Nothing AndAlso String.Equals(oMeasure.Name, oCellMeasure.Name) Then
                                                     Dim val As Object = Me.GetData(r, c)
                                                     If val IsNot Nothing AndAlso MaxValue = CDbl(val) Then
                                                         Me.SetCellStyle(r, c, MaxStyle)

@@ -130,7 +130,7 @@ PROC_COMPLETE:
                 Dim cubeLevel As Cydalio.Connectors.Olap.Level = OlapCubeHeirarchy.Snapshot.LevelList(GetLevels.Count).CubeLevel
                 Check = cubeLevel Is Nothing
                 If Check = True Then GoTo PROC_COMPLETE
-                Dim HierarchyName As String = CType(cubeLevel.ParentHierarchy.Name, String)
+                Dim HierarchyName As String = CType(cubeLevel.Hierarchy.Name, String)
                 For Each SADescendant As SADescendantLevel In ExistingNode.Descendants.LevelList
                     ' Both the hierarchy name and the level name must match; only the first
                     ' matching descendant is applied.

@@ -50,10 +50,10 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                     PI.SetupGraph(MyPivotGraphSetting)
                     Dim MeasureString As New CVStrings
 
-                    MeasureString.Add(PivotMeasure.UniqueName)
+                    MeasureString.Add(PivotMeasure.Name)
 
                     PI.Caption = PivotMeasure.Caption
-                    PI.MeasureUniqueName = PivotMeasure.UniqueName
+                    PI.MeasureUniqueName = PivotMeasure.Name
 
                     ' Keyed by the PivotMeasures type name, holding only this measure's unique
                     ' name.
