@@ -153,8 +153,8 @@ Namespace BIAnalysis.Segmentation
             mySLevel.Nodes.Add(mySNode)
 
             With mySNode
-                .BackColor = Me.RootBackColor
-                .GradientColor = Me.RootGradientColor
+                .BackColor1 = Me.RootBackColor1
+                .BackColor2 = Me.RootBackColor2
                 .ForeColor = Me.ForeColor
                 .AutoHeight = True
                 .Caption = ""
@@ -189,8 +189,8 @@ Namespace BIAnalysis.Segmentation
             mySNode = New SegmentationNode
 
             With mySNode
-                .BackColor = Me.DataBackColor
-                .GradientColor = Me.DataGradientColor
+                .BackColor1 = Me.DataBackColor1
+                .BackColor2 = Me.DataBackColor2
                 .ForeColor = Me.ForeColor
                 .AutoHeight = True
                 .Caption = ""
@@ -223,8 +223,8 @@ Namespace BIAnalysis.Segmentation
             mySNode = New SegmentationNode
 
             With mySNode
-                .BackColor = Me.SummaryBackColor
-                .GradientColor = Me.SummaryBackColor
+                .BackColor1 = Me.SummaryBackColor1
+                .BackColor2 = Me.SummaryBackColor1
                 .ForeColor = Me.ForeColor
                 .AutoHeight = True
                 .Caption = ""

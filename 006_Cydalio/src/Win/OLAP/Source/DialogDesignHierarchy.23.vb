@@ -92,7 +92,7 @@ Namespace Win.OLAP.Source
                 bResponse = oForm.Response
                 If bResponse Then
                     ' Get parser function...
-                    mvarParserFunction = oForm.GetParserFunction()
+                    mvarParserFunction = oForm.ParserFunction()
                 End If
             Finally
                 bResponse = Not oForm Is Nothing
@@ -127,7 +127,7 @@ Namespace Win.OLAP.Source
                 bResponse = oForm.Response
                 If bResponse Then
                     ' Get parser function...
-                    mvarParserFunction = oForm.GetParserFunction()
+                    mvarParserFunction = oForm.ParserFunction()
                 End If
             Finally
                 bResponse = Not oForm Is Nothing
