@@ -40,6 +40,9 @@ Namespace Connectors.Olap
         ''' <remarks></remarks>
         MSOLAPServer_AMO
         Unknown = None
+        eDefault = MSOLAPServer_2000
+        SSAS = MSOLAPServer_2000
+        AnalysisServices = MSOLAPServer_2000
     End Enum
 
     ''' <summary>
