@@ -338,10 +338,10 @@ Partial Public Class AdomdPivotTable
                         sh.DN = CStr(ph.Hierarchy.Dimension.UniqueName)
                         sh.UN = CStr(ph.UniqueName)
 
-                        If ph.Levels.Count > 0 Then
-                            For Each pl In ph.Levels
+                        If ph.PivotLevels.Count > 0 Then
+                            For Each pl In ph.PivotLevels
                                 ' Levels with no members are left out of the static hierarchy.
-                                If pl.MembersCount > 0 Then
+                                If pl.MemberCount > 0 Then
                                     sl = New StaticLevel
                                     sl.CP = CStr(pl.Level.Caption)
                                     sl.UN = CStr(pl.Level.UniqueName)

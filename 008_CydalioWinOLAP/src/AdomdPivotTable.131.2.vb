@@ -107,12 +107,12 @@ Partial Public Class AdomdPivotTable
                                 PivotFieldHierarchy = CType(PivotLayout.Axes(1).Hierarchies.Item(FieldHierarchy.UniqueName), PivotHierarchy)
                         End Select
                         If PivotFieldHierarchy IsNot Nothing Then
-                            Dim FieldLevel As PivotLevel = CType(PivotFieldHierarchy.Levels.Item(FieldMember.Level.UniqueName), PivotLevel)
+                            Dim FieldLevel As PivotLevel = CType(PivotFieldHierarchy.PivotLevels.Item(FieldMember.Level.UniqueName), PivotLevel)
                             If FieldLevel IsNot Nothing Then
                                 ' Before being added, the member is re-attached to the last level
                                 ' in the layout hierarchy's list, not to its own level. This
                                 ' changes the object the caller passed in.
-                                FieldMember.Attach(PivotFieldHierarchy.Levels(PivotFieldHierarchy.Levels.Count - 1))
+                                FieldMember.Attach(PivotFieldHierarchy.PivotLevels(PivotFieldHierarchy.PivotLevels.Count - 1))
                                 Select Case FieldMember.AxisIndex
                                     Case PivotAxisIndex.ROWS
                                         FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
@@ -768,26 +768,26 @@ Partial Public Class AdomdPivotTable
                                                 PivotFieldHierarchy = CType(PivotLayout.Axes(1).Hierarchies.Item(FieldHierarchy.UniqueName), PivotHierarchy)
                                         End Select
                                         If PivotFieldHierarchy IsNot Nothing Then
-                                            If PivotFieldHierarchy.Levels.Count > 0 Then
+                                            If PivotFieldHierarchy.PivotLevels.Count > 0 Then
                                                 ' LevelDistance is the depth of the last layout
                                                 ' level minus the depth of the member's layout
                                                 ' level. For example, with layout levels at depths
                                                 ' 1, 2 and 3 and a member on depth 2, the distance
                                                 ' is 1.
                                                 Dim LevelDistance As Integer = 0
-                                                Dim FieldLevel As PivotLevel = CType(PivotFieldHierarchy.Levels.Item(FieldMember.Level.UniqueName), PivotLevel)
+                                                Dim FieldLevel As PivotLevel = CType(PivotFieldHierarchy.PivotLevels.Item(FieldMember.Level.UniqueName), PivotLevel)
                                                 If FieldLevel IsNot Nothing Then
                                                     ' If the member's level is not in the layout
                                                     ' hierarchy, LevelDistance stays 0. In that case
                                                     ' only the equal-depth branch below can apply.
-                                                    LevelDistance = PivotFieldHierarchy.Levels(PivotFieldHierarchy.Levels.Count - 1).Depth - FieldLevel.Depth
+                                                    LevelDistance = PivotFieldHierarchy.PivotLevels(PivotFieldHierarchy.PivotLevels.Count - 1).Depth - FieldLevel.Depth
                                                 End If
                                                 ' At equal depth, the member itself is shown after
                                                 ' being re-attached to the last layout level. This
                                                 ' re-attachment changes the object the caller passed
                                                 ' in.
                                                 If FieldMember.Level.Depth = SourceLevel.Depth Then
-                                                    FieldMember.Attach(PivotFieldHierarchy.Levels(PivotFieldHierarchy.Levels.Count - 1))
+                                                    FieldMember.Attach(PivotFieldHierarchy.PivotLevels(PivotFieldHierarchy.PivotLevels.Count - 1))
                                                     Select Case FieldMember.AxisIndex
                                                         Case PivotAxisIndex.COLUMNS
                                                             FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
@@ -814,7 +814,7 @@ Partial Public Class AdomdPivotTable
                                                             MDXQuery = mvarParserBuilder.BuildQuery()
                                                     End Select
                                                 ElseIf FieldMember.Level.Depth < SourceLevel.Depth AndAlso LevelDistance > 1 Then
-                                                    FieldMember.Attach(PivotFieldHierarchy.Levels(PivotFieldHierarchy.Levels.Count - 1))
+                                                    FieldMember.Attach(PivotFieldHierarchy.PivotLevels(PivotFieldHierarchy.PivotLevels.Count - 1))
                                                     Select Case FieldMember.AxisIndex
                                                         Case PivotAxisIndex.ROWS
                                                             FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)

@@ -117,12 +117,12 @@ Partial Public Class AdomdPivotTable
                         bFormattingDone = False
                         If lvl IsNot Nothing Then
                             iRow = lvl.Index
-                            If lvl.Hierarchy.IsVisible Then
+                            If lvl.PivotHierarchy.IsVisible Then
                                 ' For the top level, its caption is repeated into every child
                                 ' level row of this column. A range from this row to the last
                                 ' child row is recorded with the member as its data. The
                                 ' member's own cell is filled after these branches.
-                                If lvl.ParentLevel Is Nothing AndAlso lvl.ChildLevel IsNot Nothing Then
+                                If lvl.Parent Is Nothing AndAlso lvl.Child IsNot Nothing Then
                                     'Top most Level Having Children levels under it
                                     oResultRange = New PivotRange(iRow, iRow, iCol, iCol)
                                     lvlChildren = lvl.Children
@@ -143,7 +143,7 @@ Partial Public Class AdomdPivotTable
                                     oResultRange.Value = member.Name
                                     Me.HeaderPivotRanges.Add(oResultRange)
 
-                                ElseIf lvl.ChildLevel Is Nothing AndAlso lvl.ParentLevel IsNot Nothing Then
+                                ElseIf lvl.Child Is Nothing AndAlso lvl.Parent IsNot Nothing Then
                                     lvlParents = lvl.Parents
                                     If lvlParents.Count > 0 Then
                                         ' Relies on the previous position having been written
@@ -220,7 +220,7 @@ Partial Public Class AdomdPivotTable
                                         End If
                                     End If
 
-                                ElseIf lvl.ParentLevel IsNot Nothing AndAlso lvl.ChildLevel IsNot Nothing Then
+                                ElseIf lvl.Parent IsNot Nothing AndAlso lvl.Child IsNot Nothing Then
                                     lvlParents = lvl.Parents
                                     If lvlParents.Count > 0 Then
                                         ' Same copy from column iCol - 1 as for the leaf
@@ -279,7 +279,7 @@ Partial Public Class AdomdPivotTable
                                         Me.HeaderPivotRanges.Add(oResultRange)
                                     End If
 
-                                ElseIf lvl.ParentLevel Is Nothing AndAlso lvl.ChildLevel Is Nothing AndAlso Not member.LevelName = "[Measures].[MeasuresLevel]" AndAlso member.ChildCount > 0 Then
+                                ElseIf lvl.Parent Is Nothing AndAlso lvl.Child Is Nothing AndAlso Not member.LevelName = "[Measures].[MeasuresLevel]" AndAlso member.ChildCount > 0 Then
                                     'A single level heading
                                     SetData(lvl.Index, iCol, member.Name)
                                     ApplyPivotStyle(lvl.Index, iCol, Me.Report.PivotStyles(cPivotStyleType.CollapsedMember))
@@ -369,9 +369,9 @@ Partial Public Class AdomdPivotTable
                     'finding merged caption ranges in the column header area
                     oResultRanges = New PivotRanges()
                     For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.Levels.Count > 1 Then
-                            iLastLevel = hh.Levels(hh.Levels.Count - 1).Index
-                            For Each lvl In hh.Levels
+                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                            iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
+                            For Each lvl In hh.PivotLevels
                                 iSpanEnd = 0
                                 For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                     ' Columns inside a span already handled are skipped.
@@ -477,9 +477,9 @@ Partial Public Class AdomdPivotTable
                     ' The Else branch restyles every cell.
                     If Me.HeaderPivotRanges.Count > 0 Then
                         For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.Levels.Count > 1 Then
-                                iLastLevel = hh.Levels(hh.Levels.Count - 1).Index
-                                For Each lvl In hh.Levels
+                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                                iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
+                                For Each lvl In hh.PivotLevels
                                     For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                         oUserData = GetUserData(lvl.Index, iCol)
                                         oFoundRange = CType(Me.HeaderPivotRanges.FindItem(lvl.Index, iCol), PivotRange)
@@ -524,9 +524,9 @@ Partial Public Class AdomdPivotTable
                         Next hh
                     Else
                         For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.Levels.Count > 1 Then
-                                iLastLevel = hh.Levels(hh.Levels.Count - 1).Index
-                                For Each lvl In hh.Levels
+                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                                iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
+                                For Each lvl In hh.PivotLevels
                                     For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                         oUserData = GetUserData(lvl.Index, iCol)
                                         If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(Ado.Member) Then
@@ -579,8 +579,8 @@ Partial Public Class AdomdPivotTable
                     ' expanded, and raw members with children are also styled expanded on this
                     ' axis, whereas the row axis styles them collapsed.
                     For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.Levels.Count > 1 Then
-                            For Each lvl In hh.Levels
+                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                            For Each lvl In hh.PivotLevels
                                 For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                     oUserData = GetUserData(lvl.Index, iCol)
                                     If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(PivotMember) Then
@@ -614,9 +614,9 @@ Partial Public Class AdomdPivotTable
                 For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
                     ' The count check here is > 0, so single-level hierarchies are checked
                     ' too, unlike the merging passes, which need more than one level.
-                    If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.Levels.Count > 0 Then
-                        iLastLevel = hh.Levels(hh.Levels.Count - 1).Index
-                        For Each lvl In hh.Levels
+                    If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 0 Then
+                        iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
+                        For Each lvl In hh.PivotLevels
                             For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                 oUserData = GetUserData(lvl.Index, iCol)
                                 If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(PivotMember) AndAlso GetCellStyle(lvl.Index, iCol) Is Nothing Then
@@ -669,8 +669,8 @@ Partial Public Class AdomdPivotTable
                                 ' The level is stored on the grid column so the corner caption
                                 ' row can show the level caption later.
                                 Me.Cols(iCol).UserData = lvl.Level
-                                If lvl.Hierarchy.IsVisible Then
-                                    If lvl.ParentLevel Is Nothing AndAlso lvl.ChildLevel IsNot Nothing Then
+                                If lvl.PivotHierarchy.IsVisible Then
+                                    If lvl.Parent Is Nothing AndAlso lvl.Child IsNot Nothing Then
                                         oResultRange = New PivotRange(iRow, iRow, iCol, iCol)
                                         lvlChildren = lvl.Children
                                         If lvlChildren.Count > 0 Then
@@ -687,7 +687,7 @@ Partial Public Class AdomdPivotTable
                                         oResultRange.Value = member.Name
                                         Me.RowPivotRanges.Add(oResultRange)
 
-                                    ElseIf lvl.ChildLevel Is Nothing AndAlso lvl.ParentLevel IsNot Nothing Then
+                                    ElseIf lvl.Child Is Nothing AndAlso lvl.Parent IsNot Nothing Then
                                         lvlParents = lvl.Parents
                                         If lvlParents.Count > 0 Then
                                             ' Relies on the previous position having been
@@ -766,7 +766,7 @@ Partial Public Class AdomdPivotTable
                                             End If
                                         End If
 
-                                    ElseIf lvl.ParentLevel IsNot Nothing AndAlso lvl.ChildLevel IsNot Nothing Then
+                                    ElseIf lvl.Parent IsNot Nothing AndAlso lvl.Child IsNot Nothing Then
                                         lvlParents = lvl.Parents
                                         If lvlParents.Count > 0 Then
                                             ' Same copy from row iRow - 1 as for the leaf level,
@@ -821,7 +821,7 @@ Partial Public Class AdomdPivotTable
                                             Me.RowPivotRanges.Add(oResultRange)
                                         End If
 
-                                    ElseIf lvl.ParentLevel Is Nothing AndAlso lvl.ChildLevel Is Nothing AndAlso Not member.LevelName = "[Measures].[MeasuresLevel]" AndAlso member.ChildCount > 0 Then
+                                    ElseIf lvl.Parent Is Nothing AndAlso lvl.Child Is Nothing AndAlso Not member.LevelName = "[Measures].[MeasuresLevel]" AndAlso member.ChildCount > 0 Then
                                         SetData(iRow, lvl.Index, member.Name)
                                         ApplyPivotStyle(iRow, lvl.Index, Me.Report.PivotStyles(cPivotStyleType.CollapsedMember))
                                     End If
@@ -838,7 +838,7 @@ Partial Public Class AdomdPivotTable
                             ' the column axis, by contrast, such members get the full member
                             ' formatting at the position GetPivotHeaderColumn returns.
                             If Not bFormattingDone AndAlso lvl IsNot Nothing Then
-                                If lvl.ParentLevel Is Nothing Then
+                                If lvl.Parent Is Nothing Then
                                     If member.DrilledDown Then
                                         SetExpandedMember(iRow, iCol, PivotAxisIndex.Row, member, lvl.Level, colHeadStyle)
                                         SetData(iRow, iCol, member.Name)
@@ -869,7 +869,7 @@ Partial Public Class AdomdPivotTable
                                         ' Indentation only applies when the parent level is
                                         ' visible; with a hidden parent the plain name is
                                         ' shown.
-                                        If Not lvl.ParentLevel.IsVisible Then
+                                        If Not lvl.Parent.IsVisible Then
                                             SetData(iRow, iCol, member.Name)
                                             ApplyPivotStyle(iRow, iCol, Me.Report.PivotStyles(cPivotStyleType.ExpandedMember))
                                             Continue For
@@ -879,7 +879,7 @@ Partial Public Class AdomdPivotTable
                                         Continue For
                                     End If
                                     If member.ChildCount > 0 Then
-                                        If lvl.ParentLevel.IsVisible Then
+                                        If lvl.Parent.IsVisible Then
                                             SetData(iRow, iCol, AdomdHelper.GetIndent(lvl.Level, "  ") & member.Name)
                                             ApplyPivotStyle(iRow, iCol, Me.Report.PivotStyles(cPivotStyleType.ExpandedMember))
                                         Else
@@ -894,7 +894,7 @@ Partial Public Class AdomdPivotTable
                                                 ApplyPivotStyle(iRow, iCol, Me.Report.PivotStyles(cPivotStyleType.CalculatedMember))
                                             End If
                                         End If
-                                    ElseIf Not lvl.ParentLevel.IsVisible Then
+                                    ElseIf Not lvl.Parent.IsVisible Then
                                         SetData(iRow, iCol, member.Name)
                                     Else
                                         ' Leaves get the level indent plus two more spaces
@@ -928,9 +928,9 @@ Partial Public Class AdomdPivotTable
                         For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
                             ' Unlike the column axis, every row hierarchy with more than one
                             ' level is merged, including measures and hidden ones.
-                            If rh.Levels.Count > 1 Then
-                                iLastLevel = rh.Levels(rh.Levels.Count - 1).Index
-                                For Each lvl In rh.Levels
+                            If rh.PivotLevels.Count > 1 Then
+                                iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
+                                For Each lvl In rh.PivotLevels
                                     ' Levels not met in any position still get their level
                                     ' stored on the column, for the corner captions.
                                     If Me.Cols(lvl.Index).UserData Is Nothing Then
@@ -1033,9 +1033,9 @@ Partial Public Class AdomdPivotTable
 
                         If Me.RowPivotRanges.Count > 0 Then
                             For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                                If Not rh.Hierarchy.IsMeasures AndAlso rh.Levels.Count > 1 Then
-                                    iLastLevel = rh.Levels(rh.Levels.Count - 1).Index
-                                    For Each lvl In rh.Levels
+                                If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                                    iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
+                                    For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                             oUserData = GetUserData(iRow, lvl.Index)
                                             oFoundRange = CType(Me.RowPivotRanges.FindItemContaining(iRow, lvl.Index), PivotRange)
@@ -1077,9 +1077,9 @@ Partial Public Class AdomdPivotTable
                             Next rh
                         Else
                             For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                                If Not rh.Hierarchy.IsMeasures AndAlso rh.Levels.Count > 1 Then
-                                    iLastLevel = rh.Levels(rh.Levels.Count - 1).Index
-                                    For Each lvl In rh.Levels
+                                If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                                    iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
+                                    For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                             oUserData = GetUserData(iRow, lvl.Index)
                                             If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(Ado.Member) Then
@@ -1127,8 +1127,8 @@ Partial Public Class AdomdPivotTable
                         End If
                     Else
                         For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                            If Not rh.Hierarchy.IsMeasures AndAlso rh.Levels.Count > 1 Then
-                                For Each lvl In rh.Levels
+                            If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                                For Each lvl In rh.PivotLevels
                                     For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                         oUserData = GetUserData(iRow, lvl.Index)
                                         If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(PivotMember) Then
@@ -1165,12 +1165,12 @@ Partial Public Class AdomdPivotTable
                     If Me.Pivot.Axes.Count > 1 Then
                         'hiding rows whose last level carries no member of its own
                         For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                            If Not rh.Hierarchy.IsMeasures AndAlso rh.Levels.Count > 0 Then
-                                iLastLevel = rh.Levels(rh.Levels.Count - 1).Index
+                            If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 0 Then
+                                iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
                                 ' For a hidden hierarchy, every row with a PivotMember at any
                                 ' of its levels is hidden, without checking ranges.
                                 If rh.IsVisible Then
-                                    For Each lvl In rh.Levels
+                                    For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                             oUserData = GetUserData(iRow, lvl.Index)
                                             If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(PivotMember) AndAlso GetCellStyle(iRow, lvl.Index) Is Nothing Then
@@ -1191,7 +1191,7 @@ Partial Public Class AdomdPivotTable
                                         Next iRow
                                     Next lvl
                                 Else
-                                    For Each lvl In rh.Levels
+                                    For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                             oUserData = GetUserData(iRow, lvl.Index)
                                             If oUserData IsNot Nothing AndAlso oUserData.GetType() Is GetType(PivotMember) Then

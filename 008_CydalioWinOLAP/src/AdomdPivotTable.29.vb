@@ -33,7 +33,7 @@ Partial Public Class AdomdPivotTable
         With Me
             ' A single-level hierarchy gets no subtotals, only a grand total column captioned
             ' in header row 0.
-            additional = MyPivotHierarchy.Levels.Count = 1
+            additional = MyPivotHierarchy.PivotLevels.Count = 1
             If additional Then
                 cosr = .Cols
                 cosr.Count = cosr.Count + 1
@@ -46,19 +46,19 @@ Partial Public Class AdomdPivotTable
                     .SetCellStyle(0, .Cols.Count - 1, .GetCellStyle(0, .FirstDataColumn))
                 End If
             Else
-                additional = MyPivotHierarchy.Levels.Count > 1
+                additional = MyPivotHierarchy.PivotLevels.Count > 1
                 If additional Then
                     ' Scanning starts after the columns taken by the row hierarchies, so row
                     ' headers never get subtotals.
                     spanbegin = .GetHierarchyLevelCount(.RowHierarchies, True)
                     span = 0
                     spanstep = 1
-                    firstLevel = MyPivotHierarchy.Levels(0).Index
-                    lastLevel = MyPivotHierarchy.Levels(MyPivotHierarchy.Levels.Count - 1).Index
-                    For Each level As PivotLevel In MyPivotHierarchy.Levels
+                    firstLevel = MyPivotHierarchy.PivotLevels(0).Index
+                    lastLevel = MyPivotHierarchy.PivotLevels(MyPivotHierarchy.PivotLevels.Count - 1).Index
+                    For Each level As PivotLevel In MyPivotHierarchy.PivotLevels
                         ' This level's ranges are rebuilt on each call. The duplicate check
                         ' below depends on them holding only bands created in this pass.
-                        level.Ranges.Clear()
+                        level.PivotRanges.Clear()
                         ' The upper bound is never reached. The loop ends through the
                         ' column-count test below, which is checked on every pass, so columns
                         ' inserted during the scan are scanned too. The last column is never
@@ -77,10 +77,10 @@ Partial Public Class AdomdPivotTable
                                 additional = codeobject.GetType Is GetType(Cydalio.Olap.Data.PivotMember)
                                 If additional Then
                                     If Not .Ranges.ContainsCell(level.Index, i) Then
-                                        additional = Not level.Ranges.ContainsCell(level.Index, i)
+                                        additional = Not level.PivotRanges.ContainsCell(level.Index, i)
                                         If additional Then span = .GetMemberSpan(level.Index, i)
                                     Else
-                                        additional = Not level.Ranges.ContainsCell(level.Index, i)
+                                        additional = Not level.PivotRanges.ContainsCell(level.Index, i)
                                         If additional Then span = .GetMemberSpan(level.Index, i)
                                     End If
                                     ' A member spanning only one column gets no subtotal
@@ -93,7 +93,7 @@ Partial Public Class AdomdPivotTable
                                     band = New PivotRange(level.Index, level.Index, i, i + span - 1)
                                     band.Text = .GetMemberCaption(level.Index, i)
                                     band.Tag = codeobject
-                                    level.Ranges.Add(band)
+                                    level.PivotRanges.Add(band)
                                     .Cols.InsertRange(band.ColumnEnd + 1, spanstep)
 
                                     ' Grid ranges lying after the band are moved right by the

@@ -48,16 +48,16 @@ Partial Public Class AdomdPivotTable
             End If
             ' Assumes Levels is ordered by level, so the first and last entries bound the visible
             ' header rows.
-            MinVisibleLevel = h.Levels(0).Level
-            MaxVisibleLevel = h.Levels(h.Levels.Count - 1).Level
+            MinVisibleLevel = h.PivotLevels(0).Level
+            MaxVisibleLevel = h.PivotLevels(h.PivotLevels.Count - 1).Level
 
-            For Each l As PivotLevel In h.Levels
+            For Each l As PivotLevel In h.PivotLevels
                 Dim PreviousPivotRange As PivotRange
                 Dim PreviousLevelMemberValue As Object
                 Dim HierarchyStart As Integer
 
                 ' Spans are rebuilt from scratch on every call.
-                l.Ranges.Clear()
+                l.PivotRanges.Clear()
                 HierarchyStart = h.Start
                 ' The real bound is checked inside the loop because inserting columns grows
                 ' Cols.Count while scanning. A For bound is evaluated only once. The last column
@@ -76,11 +76,11 @@ Partial Public Class AdomdPivotTable
                     ' the final Else and is skipped.
                     If PreviousLevelMemberValue.GetType Is GetType(PivotMember) Then
                         If Not tb_PivotCells.Contains(l.Level, y) Then
-                            If Not l.Ranges.Contains(l.Level, y) Then
+                            If Not l.PivotRanges.Contains(l.Level, y) Then
                                 colindex = GetSpanCount(l.Level, y)
                             End If
                         Else
-                            If Not l.Ranges.Contains(l.Level, y) Then
+                            If Not l.PivotRanges.Contains(l.Level, y) Then
                                 colindex = GetSpanCount(l.Level, y)
                             End If
                         End If
@@ -94,7 +94,7 @@ Partial Public Class AdomdPivotTable
                         Dim colrange As New PivotRange(l.Level, l.Level, y, y + colindex - 1)
                         colrange.Hierarchy = GetMemberHierarchy(l.Level, y)
                         colrange.LabelText = PreviousLevelMemberValue
-                        l.Ranges.Add(colrange)
+                        l.PivotRanges.Add(colrange)
                         ' Everything to the right of the span moves by c2 from here on, so the
                         ' ranges recorded for it are moved by the same amount.
                         COLUMNGRID.Cols.InsertRange(colrange.Right + 1, c2)
@@ -174,11 +174,11 @@ Partial Public Class AdomdPivotTable
                         If Not PreviousPivotRange Is Nothing Then
                             ' Only ranges of more than one cell count as spans here.
                             If PreviousPivotRange.Count > 1 Then
-                                If Not l.Ranges.Contains(l.Level, y) Then
+                                If Not l.PivotRanges.Contains(l.Level, y) Then
                                     Dim colrange As New PivotRange(PreviousPivotRange.Top, PreviousPivotRange.Right, PreviousPivotRange.Left, PreviousPivotRange.Right)
                                     colrange.Hierarchy = GetMemberHierarchy(l.Level, y)
                                     colrange.LabelText = PreviousLevelMemberValue
-                                    l.Ranges.Add(colrange)
+                                    l.PivotRanges.Add(colrange)
                                     COLUMNGRID.Cols.InsertRange(colrange.Right + 1, c2)
 
                                     Dim mycols As PivotRanges = tb_PivotCells.GetPivotCells(colrange)
@@ -240,7 +240,7 @@ Partial Public Class AdomdPivotTable
                         Else
                             ' With no merged range at this cell, the span is counted the same way
                             ' as for pivot members.
-                            If Not l.Ranges.Contains(l.Level, y) Then
+                            If Not l.PivotRanges.Contains(l.Level, y) Then
                                 colindex = GetSpanCount(l.Level, y)
                                 ' Spans on the last header row are skipped, since there is no row
                                 ' below to hold the label cell.
@@ -248,7 +248,7 @@ Partial Public Class AdomdPivotTable
                                     Dim colrange As New PivotRange(l.Level, l.Level, y, y + colindex - 1)
                                     colrange.Hierarchy = GetMemberHierarchy(l.Level, y)
                                     colrange.LabelText = PreviousLevelMemberValue
-                                    l.Ranges.Add(colrange)
+                                    l.PivotRanges.Add(colrange)
                                     COLUMNGRID.Cols.InsertRange(colrange.Right + 1, c2)
                                     If tb_PivotCells.Count > 0 Then
                                         Dim mycols As PivotRanges = tb_PivotCells.GetPivotCells(colrange)

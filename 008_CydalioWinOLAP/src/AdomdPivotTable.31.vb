@@ -58,14 +58,14 @@ Partial Public Class AdomdPivotTable
 
                 ' This needs at least one level, since Levels(0) is read directly. Rows 0 to
                 ' FirstLevelPosition - 1 belong to headers outside this hierarchy.
-                FirstLevelPosition = MyPivotHierarchy.Levels(0).Position
+                FirstLevelPosition = MyPivotHierarchy.PivotLevels(0).Position
 
                 ' we need to get the most inner row, which tells us what the max column is. 
-                LastLevelPosition = MyPivotHierarchy.Levels(MyPivotHierarchy.Levels.Count - 1).Position
+                LastLevelPosition = MyPivotHierarchy.PivotLevels(MyPivotHierarchy.PivotLevels.Count - 1).Position
 
                 ' The scan works outer level first, so columns inserted for an outer member
                 ' are already in the grid when the inner levels are scanned.
-                For Each MyPivotLevel In MyPivotHierarchy.Levels
+                For Each MyPivotLevel In MyPivotHierarchy.PivotLevels
 
                     ' while creating the columns, we need to keep track of the last used range for each member in every level.
                     ' but we first need to reset it. 

@@ -203,7 +203,7 @@ Partial Public Class AdomdPivotTable
                             ' MemberCount counts positions, not distinct members.
                             vPivotLevel.MemberCount += 1
 
-                            If vPivotLevel.IsMeasuresLevel Then
+                            If vPivotLevel.IsMeasureLevel Then
                                 vPivotMeasure = Nothing
                                 ' Measures are kept unique by unique name, so a measure repeated
                                 ' across positions is added once.
@@ -371,7 +371,7 @@ Partial Public Class AdomdPivotTable
                             vPivotLevel.MemberCount += 1
 
                             ' Row measures are collected only when the column axis held none.
-                            If vPivotLevel.IsMeasuresLevel AndAlso vSlicerAdded = False Then
+                            If vPivotLevel.IsMeasureLevel AndAlso vSlicerAdded = False Then
                                 vPivotMeasure = Nothing
                                 If Me.PivotMeasures.Count > 0 Then vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)
                                 If vPivotMeasure Is Nothing Then

@@ -111,12 +111,12 @@ Partial Public Class AdomdPivotTable
                     ' hierarchy not found on view axis 0 adds no fields and no column
                     ' groupings.
                     Dim columnHierarchy As PivotHierarchy = Me.PivotView.Axes(0).Hierarchies.Find(columnHierarchyNames.Item(columnIndex))
-                    If columnHierarchy IsNot Nothing AndAlso columnHierarchy.Levels.Count > 0 Then
+                    If columnHierarchy IsNot Nothing AndAlso columnHierarchy.PivotLevels.Count > 0 Then
                         ' Levels are sorted before they are enumerated. That fixes the order
                         ' of the Fields and of columnFieldNames, which in turn fixes the
                         ' ColumnGroupings order (outermost first).
                         columnHierarchy.SortLevels()
-                        For Each columnPivotLevel As PivotLevel In columnHierarchy.Levels
+                        For Each columnPivotLevel As PivotLevel In columnHierarchy.PivotLevels
                             If columnPivotLevel.Level IsNot Nothing Then
                                 .WriteStartElement("Field")
                                 Dim fieldName As String = String.Empty
@@ -156,9 +156,9 @@ Partial Public Class AdomdPivotTable
                     ' Row hierarchies are resolved on view axis 1. A hierarchy missing there
                     ' is skipped in the same way.
                     Dim rowHierarchy As PivotHierarchy = Me.PivotView.Axes(1).Hierarchies.Find(rowHierarchyNames.Item(rowIndex))
-                    If rowHierarchy IsNot Nothing AndAlso rowHierarchy.Levels.Count > 0 Then
+                    If rowHierarchy IsNot Nothing AndAlso rowHierarchy.PivotLevels.Count > 0 Then
                         rowHierarchy.SortLevels()
-                        For Each rowPivotLevel As PivotLevel In rowHierarchy.Levels
+                        For Each rowPivotLevel As PivotLevel In rowHierarchy.PivotLevels
                             If rowPivotLevel.Level IsNot Nothing Then
                                 .WriteStartElement("Field")
                                 Dim fieldName As String = String.Empty

@@ -75,7 +75,7 @@ Partial Public Class AdomdPivotTable
 
           Select Case MyAxisType
             Case PivotAxisIndex.ROWS
-              For Each MyPivotLevel In MyPivotHierarchy.Levels
+              For Each MyPivotLevel In MyPivotHierarchy.PivotLevels
                 ' Depth 0 is skipped. For row headers the level depth is used as the grid column
                 ' index, so each level is read from its own header column.
                 If MyPivotLevel.Depth > 0 Then
@@ -134,7 +134,7 @@ Partial Public Class AdomdPivotTable
               Next
 
             Case PivotAxisIndex.COLUMNS
-              For Each MyPivotLevel2 In MyPivotHierarchy.Levels
+              For Each MyPivotLevel2 In MyPivotHierarchy.PivotLevels
                 If MyPivotLevel2.Depth > 0 Then
 
                   For j = FirstColumn To FirstColumn + Me.PivotData.ColumnCount - 1

@@ -25,9 +25,9 @@ Partial Public Class AdomdPivotTable
 			' Sort hierarchies are skipped completely.
 			If IsSortUniqueName(myHierarchy.UniqueName) Then
 			Else
-				Dim IndexFrom As Integer = myHierarchy.Levels(0).Index
-				Dim IndexTo As Integer = myHierarchy.Levels(myHierarchy.Levels.Count - 1).Index
-				For Each pvtLevel As PivotLevel In myHierarchy.Levels
+				Dim IndexFrom As Integer = myHierarchy.PivotLevels(0).Index
+				Dim IndexTo As Integer = myHierarchy.PivotLevels(myHierarchy.PivotLevels.Count - 1).Index
+				For Each pvtLevel As PivotLevel In myHierarchy.PivotLevels
 					' Ranges for the level are rebuilt from scratch on each call.
 					pvtLevel.PivotRanges.Clear()
 					Dim hierarchyPosition As Integer = myHierarchy.Position
