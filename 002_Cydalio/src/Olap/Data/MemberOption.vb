@@ -74,6 +74,9 @@ Namespace Olap.Data
         DescendantLevel = 25
         Expression = 26
         ParallelPeriods = 27
+        PreviousSibling = Option_PrevMember
+        NextSibling = Option_NextMember
+        MemberDescendants = Option_Descendants
 
     End Enum
 #End Region
