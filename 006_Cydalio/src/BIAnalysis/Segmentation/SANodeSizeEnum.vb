@@ -12,6 +12,7 @@ Public Enum SANodeSizeEnum
     ''' </summary>
     Small
     Medium
+    Middle = Medium
     Large
 End Enum
 End Namespace

@@ -14,5 +14,8 @@ Public Enum SANodeTypeEnum
     Parent
     Data
     Summary
+    Segment = Parent
+    Leaf = Data
+    Total = Summary
 End Enum
 End Namespace

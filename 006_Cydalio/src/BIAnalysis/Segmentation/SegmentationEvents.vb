@@ -41,5 +41,7 @@ Public Enum SegmentationEvents
     Segmentation_Removed
     Segmentation_Completed
     AddCurrentMemberGraph
+    ctlInitialized
+    ctlDataChanged
 End Enum
 End Namespace
