@@ -72,7 +72,7 @@ Partial Public Class PowerPanels
 
                 If bDocument Is Nothing Then Return
 
-                eReportSheetTypes = bDocument.ReportSheetTypes
+                eReportSheetTypes = CType(bDocument, CVMultiReport).GetReportSheetTypes()
 
                 ' Opens a floating PowerWindow holding every report sheet type of the current
                 ' document, with this form as its IPowerPanel.
@@ -136,7 +136,7 @@ Partial Public Class PowerPanels
         Try
             ' If Sheet is not a CVReportSheet, CType throws and the catch below turns the
             ' command into a no-op.
-            Dim roCVReport As CVReportSheet = CType(roBCSysDoc.Sheet, CVReportSheet)
+            Dim roCVReport As CVReportSheet = CType(roBCSysDoc.CurrentSheet, CVReportSheet)
 
             If roCVReport IsNot Nothing Then
 
@@ -214,7 +214,7 @@ Partial Public Class PowerPanels
             ' The ribbon button and the menu item share the whole-document refresh.
             Case MySender Is Me.RSBRefresh OrElse MySender Is Me.RBRefreshDocument
 
-                roBCSysDoc.Refresh()
+                CType(roBCSysDoc, CVMultiReport).RefreshAll()
 
             Case MySender Is Me.RBRefreshSheet
 
@@ -308,11 +308,11 @@ Partial Public Class PowerPanels
 
                 ' Panel rename always targets the first panel of the sheet, not the current
                 ' panel.
-                lsOldName = roBCSysDoc.Sheet.ReportSheet.Panels(0).PanelText
+                lsOldName = roBCSysDoc.CurrentSheet.ReportSheet.Panels(0).PanelText
 
             Case MySender Is Me.RBRenameSheet
 
-                lsOldName = roBCSysDoc.Sheet.Text
+                lsOldName = roBCSysDoc.CurrentSheet.Text
 
         End Select
 
@@ -344,11 +344,11 @@ Partial Public Class PowerPanels
 
                     Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
-                        roBCSysDoc.Sheet.ReportSheet.Panels(0).PanelText = lsNewName
+                        roBCSysDoc.CurrentSheet.ReportSheet.Panels(0).PanelText = lsNewName
 
                     Case MySender Is Me.RBRenameSheet
 
-                        roBCSysDoc.Sheet.Text = lsNewName
+                        roBCSysDoc.CurrentSheet.Text = lsNewName
 
                 End Select
 

@@ -59,7 +59,7 @@ Partial Public Class PowerPanels
         ' Close called before the tab goes away.
         Dim IDocument As Type = e.TabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).Name)
         If IDocument IsNot Nothing AndAlso IDocument.IsInterface Then
-            CType(e.TabPage, Cydalio.Win.OLAP.Source.IBaseDocument).Close()
+            CType(e.TabPage, Cydalio.Win.OLAP.Source.CVMultiReport).CloseDocument()
         End If
     End Sub
 

@@ -181,7 +181,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Sub
                     End If
 
-                    MyGraphPanel = CType(MyGraphDocument.GetPanel(MyPivotGraphQuery.PanelID), SmartPanel)
+                    MyGraphPanel = CType(MyGraphDocument.GetPanelByID(MyPivotGraphQuery.PanelID), SmartPanel)
 
                     If MyGraphPanel Is Nothing Then
                         Exit Sub
@@ -296,7 +296,7 @@ Namespace Global.Cydalio.ClearView
                         Exit Sub
                     End If
 
-                    MyGraph3DPanel = CType(MyGraph3DDocument.GetPanel(MyPivotGraph3DQuery.PanelID), SmartPanel)
+                    MyGraph3DPanel = CType(MyGraph3DDocument.GetPanelByID(MyPivotGraph3DQuery.PanelID), SmartPanel)
 
                     If MyGraph3DPanel Is Nothing Then
                         Exit Sub
