@@ -469,4 +469,13 @@ EndRecursiveFind:
         End Try
         Return RepositoryFileName
     End Function
+
+    ''' <summary>
+    ''' True when the solution has at least one registered data source.
+    ''' </summary>
+    Public ReadOnly Property HasDataSource() As Boolean
+        Get
+            Return Me.DataSourceClient.DataSources.Count > 0
+        End Get
+    End Property
 End Class

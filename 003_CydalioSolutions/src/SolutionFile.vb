@@ -418,4 +418,12 @@ Partial Public Class SolutionFile
         End Try
     End Function
 
+    ''' <summary>
+    ''' True while the report file is still on disk, so it can be opened.
+    ''' </summary>
+    Public ReadOnly Property CanOpen() As Boolean
+        Get
+            Return System.IO.File.Exists(Me.FullName)
+        End Get
+    End Property
 End Class

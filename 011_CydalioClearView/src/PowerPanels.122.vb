@@ -39,7 +39,7 @@ Partial Public Class PowerPanels
                             ' Only the first loaded solution is searched for the file. An empty
                             ' solution list throws here, and the outer Catch then stops the
                             ' remaining files without any message.
-                            MySolution = CType(mS(0).GetItem(MyFile), Solutions.SolutionFile)
+                            MySolution = CType(mS(0).GetExternalSolutionFile(MyFile), Solutions.SolutionFile)
                             If MySolution IsNot Nothing Then
                                 SolutionSource.ExecuteExternalReport(MySolution)
                             End If

@@ -167,7 +167,7 @@ Partial Public Class PowerPanels
     Private Sub OnRibbonVisualStyleChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 
         ' Office 2010 styles get white panels. Every other style uses the system control colour.
-        Select Case Ribbon.VisualStyle
+        Select Case CPRibbon.VisualStyle
             Case VisualStyle.Office2010Blue, VisualStyle.Office2010Black, VisualStyle.Office2010Silver
                 pnlExplorers.BackColor = Color.White
                 pnlCubeObjects.BackColor = Color.White

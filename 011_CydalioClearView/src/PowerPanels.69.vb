@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
         PivotGraphPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraphPanel Is Nothing Then Exit Sub
 
-        PivotGraphMeasures = CType(MyPivotTable.Query.Measures, PivotMeasures)
+        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
         If PivotGraphMeasures Is Nothing Then Exit Sub
         If PivotGraphMeasures.Count <= 0 Then Exit Sub
 
@@ -197,7 +197,7 @@ Partial Public Class PowerPanels
         PivotGraph3DPanel = TryCast(MyPivotTable.Parent, SmartPanel)
         If PivotGraph3DPanel Is Nothing Then Exit Sub
 
-        PivotGraphMeasures = CType(MyPivotTable.Query.Measures, PivotMeasures)
+        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
         If PivotGraphMeasures Is Nothing Then Exit Sub
         If PivotGraphMeasures.Count <= 0 Then Exit Sub
 

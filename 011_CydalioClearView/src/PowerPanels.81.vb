@@ -39,12 +39,12 @@ Partial Public Class PowerPanels
         ' Only pivot tables in the default query usage mode can change source or open the MDX
         ' designer.
         If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Default Then Exit Sub
-        If PivotTable.DataSource Is Nothing Then Exit Sub
-        If PivotTable.DataSource.Cube Is Nothing Then Exit Sub
+        If PivotTable.QueryDataSource Is Nothing Then Exit Sub
+        If PivotTable.QueryDataSource.Cube Is Nothing Then Exit Sub
 
         ObjectDataSource = Nothing
 
-        dlgChangeDataSource = New FormPivotChangeDataSource(Me, PivotTable.DataSource)
+        dlgChangeDataSource = New FormPivotChangeDataSource(Me, PivotTable.QueryDataSource)
         Try
 
             dlgChangeDataSource.ShowDialog(Me)
@@ -82,7 +82,7 @@ Partial Public Class PowerPanels
         If PivotTable.PivotTablePanel Is Nothing Then Exit Sub
         If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Default Then Exit Sub
 
-        PowerMDXDesigner = New PowerMDXDesigner(Me, PivotTable.DataSource)
+        PowerMDXDesigner = New PowerMDXDesigner(Me, PivotTable.QueryDataSource)
         Try
 
             PowerMDXDesigner.InitialiseControls()

@@ -48,7 +48,7 @@ Partial Public Class PowerPanels
 
         Try
 
-            ReportFileName = Me.SolutionClient.Solutions(0).GetNewReportFileName()
+            ReportFileName = Me.SolutionClient.Solutions(0).GetRepositoryReportFileName()
 
             If String.IsNullOrEmpty(ReportFileName) Then
                 Return
@@ -63,17 +63,17 @@ Partial Public Class PowerPanels
             ' looked up by that file name.
             MyXmlDocument.Save(ReportFileName)
 
-            MySolutionFile = Me.SolutionClient.Solutions(0).GetSolutionFile(ReportFileName)
+            MySolutionFile = Me.SolutionClient.Solutions(0).ExternalReports.GetQueryFile(ReportFileName)
 
             If MySolutionFile Is Nothing Then
                 Return
             End If
 
-            If MySolutionFile.ReportSheetType Is Nothing Then
+            If MySolutionFile.ReportSheetTypes Is Nothing Then
                 Return
             End If
 
-            If MySolutionFile.ReportSheetType.Count <= 0 Then
+            If MySolutionFile.ReportSheetTypes.Count <= 0 Then
                 Return
             End If
 
@@ -82,7 +82,7 @@ Partial Public Class PowerPanels
             IsDocumentChanged = True
 
             fRoot = Me
-            mySP = New DockMultiReport(fRoot, MySolutionFile.ReportSheetType)
+            mySP = New DockMultiReport(fRoot, MySolutionFile.ReportSheetTypes)
 
             mySP.CVDocumentSource = CVDocumentSourceEnum.Dashboard
 

@@ -85,7 +85,7 @@ Partial Public Class PowerPanels
                 ' When the query carries no setting, the default setting for its graph type is
                 ' used.
                 If myPivotGraphSetting Is Nothing Then
-                    myPivotGraphSetting = DirectCast(GetPivotGraphSetting(myPivotGraph.Type), PivotGraphSetting)
+                    myPivotGraphSetting = DirectCast(PivotGraphSetting(myPivotGraph.Type), PivotGraphSetting)
                 End If
                 '>Display a pivot graph here based on the result in segmentation.
                 myPivot = DirectCast(MySender.CreatePivotGraph(myPivotGraphSetting, myPivotGraph), PivotGraph)

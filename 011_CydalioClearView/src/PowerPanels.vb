@@ -62,11 +62,11 @@ Partial Public Class PowerPanels
 
         If (MyPivotTable Is Nothing) Then Exit Sub
 
-        If (MyPivotTable.Query Is Nothing) Then Exit Sub
+        If (MyPivotTable.PivotData Is Nothing) Then Exit Sub
 
-        If (MyPivotTable.Query.MeasureCount <= 0) Then Exit Sub
+        If (MyPivotTable.MeasureCount <= 0) Then Exit Sub
 
-        MyMeasures = MyPivotTable.Query.Measures
+        MyMeasures = MyPivotTable.PivotData.PivotMeasures
 
         If (MyMeasures Is Nothing) Then Exit Sub
 
