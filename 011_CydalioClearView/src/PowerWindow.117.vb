@@ -50,11 +50,11 @@ Partial Class PowerWindow
     Implements Cydalio.Common.IColorSchema
 
     Private Sub DockingTabRight_TabPageClosed(ByVal MySender As Object, ByVal e As C1.Win.C1Command.TabPageEventArgs)
-        If DockingTab_Right.Pages.Count > 0 Then
-            SplitContainer_Right.Panel2Collapsed = (DockingTab_Right.Pages.Count = 0)
+        If DockingTabRight.TabPages.Count > 0 Then
+            SplitContainer_Right.Panel2Collapsed = (DockingTabRight.TabPages.Count = 0)
 
             Dim MyPage As C1DockingTabPage
-            For Each MyPage In DockingTab_Right.Pages
+            For Each MyPage In DockingTabRight.TabPages
                 ' Only the first visible page in collection order is selected; hidden pages are
                 ' skipped.
                 If MyPage.Visible = True Then
@@ -103,8 +103,8 @@ Partial Class PowerWindow
 
         Dim MyPage As C1DockingTabPage
 
-        If DockingTab_View.Pages.Count > 0 Then
-            For Each MyPage In DockingTab_View.Pages
+        If DockingTabFill.TabPages.Count > 0 Then
+            For Each MyPage In DockingTabFill.TabPages
                 ' GetInterface returns Nothing unless the page type implements IBaseDocument, so
                 ' pages that are not documents are skipped.
                 MyInterface = MyPage.GetType.GetInterface(GetType(IBaseDocument).FullName)
@@ -135,8 +135,8 @@ Partial Class PowerWindow
         Dim MyDocument As IBaseDocument
         Dim MySheet As CVReportSheet
 
-        If DockingTab_View.Pages.Count > 0 Then
-            For Each MyPage In DockingTab_View.Pages
+        If DockingTabFill.TabPages.Count > 0 Then
+            For Each MyPage In DockingTabFill.TabPages
                 MyInterface = MyPage.GetType.GetInterface(GetType(IBaseDocument).FullName)
 
                 If MyInterface IsNot Nothing AndAlso MyInterface.IsInterface Then

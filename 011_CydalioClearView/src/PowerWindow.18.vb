@@ -41,7 +41,7 @@ Partial Public Class PowerWindow
         Get
 
 
-            Dim rs As CVReportSheet = Me.CurrentObject
+            Dim rs As CVReportSheet = Me.CurrentSheet
             If rs Is Nothing Then
                 Return Nothing
             End If

@@ -86,7 +86,7 @@ Partial Public Class PowerWindow
         End If
 
         ' Runs for every non-null sender, refreshing the ribbon after any header or footer change.
-        Me.UpdateRibbon()
+        Me.InitialiseRibbon()
 
     End Sub
 
@@ -101,17 +101,17 @@ Partial Public Class PowerWindow
         MyGraph = Me.PivotGraph
         If MyGraph Is Nothing Then Exit Sub
 
-        If MySender Is RTBHeader Then
+        If MySender Is RTBGraph2DHeader Then
             ' A hidden header keeps its text unchanged; typing while it is hidden is ignored.
             If MyGraph.Header.Visible = False Then Exit Sub
 
-            MyGraph.Header.Text = RTBHeader.Text
+            MyGraph.Header.Text = RTBGraph2DHeader.Text
 
-        ElseIf MySender Is RTBFooter Then
+        ElseIf MySender Is RTBGraph2DFooter Then
             ' Same rule for the footer: text is copied only while it is visible.
             If MyGraph.Footer.Visible = False Then Exit Sub
 
-            MyGraph.Footer.Text = RTBFooter.Text
+            MyGraph.Footer.Text = RTBGraph2DFooter.Text
         End If
 
     End Sub

@@ -65,11 +65,11 @@ Partial Public Class PowerWindow
             Return res
         End If
 
-        If Me.DockingMngr.Pages.Count <= 0 Then
+        If Me.DockingTabFill.TabPages.Count <= 0 Then
             Return res
         End If
 
-        For Each elem As C1DockingTabPage In Me.DockingMngr.Pages
+        For Each elem As C1DockingTabPage In Me.DockingTabFill.TabPages
             ' Only pages implementing IBaseDocument are searched. Other page types are
             ' skipped.
             Dim ty1 As Type = elem.GetType.GetInterface(GetType(IBaseDocument).ToString)
@@ -123,11 +123,11 @@ Partial Public Class PowerWindow
             Return False
         End If
 
-        If Me.DockingMngr.Pages.Count <= 0 Then
+        If Me.DockingTabFill.TabPages.Count <= 0 Then
             Return False
         End If
 
-        For Each elem As C1DockingTabPage In Me.DockingMngr.Pages
+        For Each elem As C1DockingTabPage In Me.DockingTabFill.TabPages
             Dim ty1 As Type = elem.GetType.GetInterface(GetType(IBaseDocument).ToString)
             If Not ty1 Is Nothing AndAlso ty1.IsInterface Then
                 Dim par1 As IBaseDocument = elem
@@ -149,9 +149,9 @@ Partial Public Class PowerWindow
 
         Dim res As SmartPanel = Nothing
 
-        If Me.DockingMngr.Pages.Count > 0 Then
+        If Me.DockingTabFill.TabPages.Count > 0 Then
 
-            For Each elem As C1DockingTabPage In Me.DockingMngr.Pages
+            For Each elem As C1DockingTabPage In Me.DockingTabFill.TabPages
                 Dim ty1 As Type = elem.GetType.GetInterface(GetType(IBaseDocument).ToString)
                 If Not ty1 Is Nothing AndAlso ty1.IsInterface Then
                     Dim par As IBaseDocument = elem
@@ -190,10 +190,10 @@ Partial Public Class PowerWindow
         Me.rbCopyPanel.Tag = New PPCopyPanel(par.PanelID, Nothing)
 
         rbPastePanel.Enabled = (Not Me.rbCopyPanel.Tag Is Nothing) AndAlso IsCopyPanelPresent()
-        rbPasteMembers.Enabled = (Not Me.rbCopyPanelMembers.Tag Is Nothing) AndAlso IsCopyPanelMembersPresent()
+        RBPastePanelMembers.Enabled = (Not Me.rbCopyPanelMembers.Tag Is Nothing) AndAlso IsCopyPanelMembersPresent()
         ' The general Paste command must be set after the two specific commands, because it
         ' reads their Enabled state.
-        rbPaste.Enabled = rbPastePanel.Enabled OrElse rbPasteMembers.Enabled
+        RSBPaste.Enabled = rbPastePanel.Enabled OrElse RBPastePanelMembers.Enabled
     End Sub
 
     Friend Sub OnRBCopyPanelMembers(ByVal MySender As Object, ByVal e As System.EventArgs)

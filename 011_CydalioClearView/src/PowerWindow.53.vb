@@ -45,8 +45,8 @@ Partial Public Class PowerWindow
         If MyCopyPanel.Tag.GetType IsNot GetType(Cydalio.OlapParser.ParserBuilder) Then Return
 
         MyPanel = Nothing
-        If DocumentTab.TabPages.Count > 0 Then
-            For Each MyTabPage As C1.Win.C1Command.C1DockingTabPage In DocumentTab.TabPages
+        If DockingTabFill.TabPages.Count > 0 Then
+            For Each MyTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                 ' The interface is looked up by its simple name, and tab pages that don't
                 ' implement it are skipped.
                 MyInterface = MyTabPage.GetType.GetInterface(GetType(IBaseDocument).Name)
@@ -94,8 +94,8 @@ Partial Public Class PowerWindow
         If String.IsNullOrEmpty(MyCopyPanel.PanelID) Then Return
 
         MyPanel = Nothing
-        If DocumentTab.TabPages.Count > 0 Then
-            For Each MyTabPage As C1.Win.C1Command.C1DockingTabPage In DocumentTab.TabPages
+        If DockingTabFill.TabPages.Count > 0 Then
+            For Each MyTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                 MyInterface = MyTabPage.GetType.GetInterface(GetType(IBaseDocument).Name)
                 If MyInterface IsNot Nothing AndAlso MyInterface.IsInterface Then
                     MyDocument = CType(CObj(MyTabPage), IBaseDocument)

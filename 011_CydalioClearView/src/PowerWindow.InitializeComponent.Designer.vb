@@ -1874,5 +1874,15 @@ Partial Class PowerWindow
     End Sub
 
 #End Region
+    ' The panel header menu items that CreatePanelHeaderMenus (PowerWindow.53) creates.
+    Friend WithEvents MenuCopyPanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPastePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPastePanelMembers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuClosePanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRefreshPanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPanelProperties As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNewWindowTable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNewWindowGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuNewWindowGraph3D As System.Windows.Forms.ToolStripMenuItem
 
 End Class
