@@ -118,10 +118,10 @@ Partial Public Class PowerPanels
         ' the front.
         If Not FilterExplorer.Visible Then
             FilterExplorer.Visible = True
-            FilterExplorer.InitializeFilterExplorer(PivotTable)
+            FilterExplorer.AddPivotFilterSource(PivotTable)
         End If
         FilterExplorer.BringToFront()
-        SetPanelProgress(CompletedActionMessage, False)
+        SetPanelProgress(My.Resources.Ready, False)
         SetCursor(Cursors.Default)
 
     End Sub
@@ -143,11 +143,16 @@ Partial Public Class PowerPanels
             CubeObjectsExplorer.Visible = True
         End If
         CubeObjectsExplorer.BringToFront()
-        SetPanelProgress(CompletedActionMessage, False)
+        SetPanelProgress(My.Resources.Ready, False)
         SetCursor(Cursors.Default)
 
     End Sub
 
 #End Region
 
+    ''' <summary>
+    ''' Status bar texts while the explorers load.
+    ''' </summary>
+    Private Const LoadingFilterExplorerMessage As String = "Loading the filter explorer"
+    Private Const LoadingCubeExplorerMessage As String = "Loading the cube explorer"
 End Class

@@ -54,7 +54,7 @@ Partial Public Class PowerPanels
       ' Parameters are activated only if the dialog returned True, after the dialog has been
       ' disposed.
       If Ok Then
-        DoActivateParameters(MyCurrentReport)
+        InitialiseActivePanelParametersMenus(MyCurrentReport)
       End If
     End If
   End Sub
@@ -69,10 +69,10 @@ Partial Public Class PowerPanels
 
     ' Both menus and the toolbar list are cleared first so that repeated calls rebuild them
     ' instead of adding duplicate buttons.
-    SmartPanelsStrip.Visible = True
+    RTParameters.Visible = True
     RMParameterEdit.Items.Clear()
     RMParameterRemove.Items.Clear()
-    SmartPanels.ToolBars.Clear()
+    RGParametersList.Items.Clear()
     RMParameterEdit.Text = "Edit"
     RMParameterRemove.Text = "Remove"
 
@@ -96,25 +96,25 @@ Partial Public Class PowerPanels
       Next
 
       For Each myPanelParam As Solutions.PivotParameter In MyPivotTable.Parameters
-        SmartPanels.ToolBars.Add(GetParameterToolBar(myPanelParam, False, Nothing))
+        RGParametersList.Items.Add(GetParameterToolBar(myPanelParam, False, Nothing))
       Next
     End If
 
     ' The separator and "View Report" button are added only when at least one parameter toolbar
     ' exists.
-    If SmartPanels.ToolBars.Count > 0 Then
-      SmartPanels.ToolBars.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+    If RGParametersList.Items.Count > 0 Then
+      RGParametersList.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
       myExec = New CVRibbonButton("View Report")
       myExec.TextImageRelation = C1.Win.C1Ribbon.TextImageRelation.ImageAboveText
       AddHandler myExec.Click, AddressOf OnMenuParameterExecute
 
-      SmartPanels.ToolBars.Add(myExec)
+      RGParametersList.Items.Add(myExec)
     End If
 
     ' Empty Edit and Remove menus are hidden rather than shown blank.
     RMParameterEdit.Visible = RMParameterEdit.Items.Count > 0
     RMParameterRemove.Visible = RMParameterRemove.Items.Count > 0
-    ParameterManager.Visible = SmartPanelsStrip.Visible
+    RGParameters.Visible = RTParameters.Visible
   End Sub
 
   Private Function IsParameterInLinkedList(ByVal MyID As String) As Boolean
@@ -151,7 +151,7 @@ Partial Public Class PowerPanels
 
     ' Cleared even when there is no document, so toolbars from the previous document do not
     ' linger.
-    LinkedParameters.ToolBars.Clear()
+    RGLinkedParameters.Items.Clear()
 
     If myDoc IsNot Nothing AndAlso myDoc.LinkedParameters.Count > 0 Then
       myCreate = True
@@ -162,16 +162,16 @@ Partial Public Class PowerPanels
         ' Linked entries whose ID gives Nothing here are skipped and get no toolbar.
         MyParam = myDoc.Parameters(myLinkedParameter.ID)
         If MyParam IsNot Nothing Then
-          LinkedParameters.ToolBars.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.Parameters))
+          RGLinkedParameters.Items.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.Parameters))
         End If
       Next
 
-      If SmartPanels.ToolBars.Count > 0 Then
-        LinkedParameters.ToolBars.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+      If RGParametersList.Items.Count > 0 Then
+        RGLinkedParameters.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
         myNew = New CVRibbonButton("View Report")
         myNew.TextImageRelation = C1.Win.C1Ribbon.TextImageRelation.ImageAboveText
         AddHandler myNew.Click, AddressOf OnMenuParameterExecuteLinked
-        LinkedParameters.ToolBars.Add(myNew)
+        RGLinkedParameters.Items.Add(myNew)
       End If
     End If
   End Sub
