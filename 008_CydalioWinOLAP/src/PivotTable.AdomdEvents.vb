@@ -9,7 +9,7 @@ Partial Public Class AdomdPivotTable
     ''' turns the object into parser objects, adds them to that axis, rebuilds the MDX and runs it.
     ''' Any input the branch does not handle adds nothing and runs no query.
     ''' </summary>
-    Public Overrides Sub DoDimensionSourceRequest(ByVal MyProperty As Cydalio.Win.OLAP.Source.CubeObjectsSourceEnum, ByRef MyDataObject As Object)
+    Public Overrides Sub DoDimensionSourceRequest(ByVal MyProperty As Cydalio.Win.OLAP.CubeObjectsSourceEnum, ByRef MyDataObject As Object)
         Dim pgObj As Cydalio.OlapParser.ParserObject = Nothing
         Dim strQuery As String
 
@@ -27,7 +27,7 @@ Partial Public Class AdomdPivotTable
 
 
         Select Case MyProperty
-            Case Cydalio.Win.OLAP.Source.CubeObjectsSourceEnum.RowDimensionMember
+            Case Cydalio.Win.OLAP.CubeObjectsSourceEnum.AddToRow
                 If MyDataObject Is Nothing Then Exit Sub
 
                 ' The type tests below compare exact runtime types, so an instance of a subclass
@@ -135,7 +135,7 @@ Partial Public Class AdomdPivotTable
                     ExecuteQuery(strQuery, False)
                 End If
 
-            Case Cydalio.Win.OLAP.Source.CubeObjectsSourceEnum.ColumnDimensionMember
+            Case Cydalio.Win.OLAP.CubeObjectsSourceEnum.AddToColumn
                 If MyDataObject Is Nothing Then Exit Sub
 
                 Select Case True
@@ -226,7 +226,7 @@ Partial Public Class AdomdPivotTable
                     ExecuteQuery(strQuery, False)
                 End If
 
-            Case Cydalio.Win.OLAP.Source.CubeObjectsSourceEnum.FilterDimensionMember
+            Case Cydalio.Win.OLAP.CubeObjectsSourceEnum.AddToFilter
                 If MyDataObject Is Nothing Then Exit Sub
 
                 ' pchDim starts as Nothing so that any type not handled below leaves it unset. The
@@ -312,7 +312,7 @@ Partial Public Class AdomdPivotTable
                     ExecuteQuery(strQuery, False)
                 End If
 
-            Case Cydalio.Win.OLAP.Source.CubeObjectsSourceEnum.PovMember
+            Case Cydalio.Win.OLAP.CubeObjectsSourceEnum.AddToReportFilters
                 If MyDataObject Is Nothing Then Exit Sub
 
                 Select Case True
