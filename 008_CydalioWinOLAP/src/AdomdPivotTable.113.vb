@@ -29,7 +29,7 @@ Partial Public Class AdomdPivotTable
         I = Me.FirstDataCol
 
         Select Case Me.MeasureAxis
-            Case PivotAxisIndex.None, PivotAxisIndex.Filter, PivotAxisIndex.Columns
+            Case PivotAxisIndex.None, PivotAxisIndex.AxisIndexFilter, PivotAxisIndex.Columns
                 If MyMode = PivotShowMode.SparkLines OrElse MyMode = PivotShowMode.SparkLinesRight Then
                     z1 = Me.GetFlexGridStyle(PivotTableStyles.SparkLineRight)
                     z = Me.GetFlexGridStyle(PivotTableStyles.ColumnHeader)

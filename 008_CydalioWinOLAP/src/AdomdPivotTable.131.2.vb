@@ -854,7 +854,7 @@ Partial Public Class AdomdPivotTable
                                 ParserQuery.Slicer.Objects.Add(New ParserObject(SliceMember))
                                 ParserQuery.Slicer.Refresh(True)
                             Else
-                                Dim SlicePivotMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, PivotAxisIndex.FILTERS, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                Dim SlicePivotMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, PivotAxisIndex.AxisIndexFilter, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
                                 ParserQuery.Slicer.Objects.Add(New ParserObject(SlicePivotMember))
                                 ParserQuery.Slicer.Refresh(True)
                             End If

@@ -43,7 +43,7 @@ Partial Public Class AdomdPivotTable
         If mvarOrgAxisIndex <> PivotAxisIndex.NoneIndex Then
 
             Select Case mvarOrgAxisIndex
-                Case PivotAxisIndex.ColumnIndex
+                Case PivotAxisIndex.AxisIndexColumn
                     If Result.Axes IsNot Nothing Then
                         ' The column filter entry needs at least two axes and more than one
                         ' member on axis 0.
@@ -62,7 +62,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
 
-                Case PivotAxisIndex.RowIndex
+                Case PivotAxisIndex.AxisIndexRow
                     If Result.Axes IsNot Nothing Then
                         ' The row filter entry needs only one member on axis 1.
                         If Result.Axes(1).Members.Count > 0 Then
@@ -88,7 +88,7 @@ Partial Public Class AdomdPivotTable
 
                     If mvarParentHierarchy IsNot Nothing Then
                         Select Case mvarOrgAxisIndex
-                            Case PivotAxisIndex.NoneIndex, PivotAxisIndex.ColumnIndex
+                            Case PivotAxisIndex.NoneIndex, PivotAxisIndex.AxisIndexColumn
                                 ' Hierarchies are looked up by the parent hierarchy's Name. A
                                 ' name missing from the builder leaves mvarCalcMembers
                                 ' Nothing, so no edit entries appear.
@@ -97,7 +97,7 @@ Partial Public Class AdomdPivotTable
                                     mvarCalcMembers = CType(mvarParserBuilder.Columns.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
                                 End If
 
-                            Case PivotAxisIndex.RowIndex
+                            Case PivotAxisIndex.AxisIndexRow
                                 mvarParserHierarchy = CType(mvarParserBuilder.Rows.Hierarchies.Item(mvarParentHierarchy.Name), ParserHierarchy)
                                 If mvarParserHierarchy IsNot Nothing Then
                                     mvarCalcMembers = CType(mvarParserBuilder.Rows.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
@@ -156,7 +156,7 @@ Partial Public Class AdomdPivotTable
                 mvarLngIndex = -1
 
                 Select Case mvarOrgAxisIndex
-                    Case PivotAxisIndex.ColumnIndex
+                    Case PivotAxisIndex.AxisIndexColumn
                         If Result.Axes IsNot Nothing Then
                             If Result.Axes.Count > 1 Then
                                 If Result.Axes(0).Members.Count > 1 Then
@@ -169,7 +169,7 @@ Partial Public Class AdomdPivotTable
                             End If
                         End If
 
-                    Case PivotAxisIndex.RowIndex
+                    Case PivotAxisIndex.AxisIndexRow
                         If Result.Axes IsNot Nothing Then
                             If Result.Axes.Count > 1 Then
                                 If Result.Axes(1).Members.Count > 1 Then

@@ -75,7 +75,7 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Add(menuItem)
 
         'Drill down
-        If fAxis <> PivotAxisIndex.Filter Then
+        If fAxis <> PivotAxisIndex.AxisIndexFilter Then
             pivotMember = New AdomdPivotMember(MyMember, fAxis)
             fMembers = Nothing
             iIndex = -1
@@ -171,7 +171,7 @@ Partial Public Class AdomdPivotTable
         End If
 
         'Move to filter
-        If fAxis <> PivotAxisIndex.Filter Then
+        If fAxis <> PivotAxisIndex.AxisIndexFilter Then
             Select Case fAxis
                 Case PivotAxisIndex.Columns
                     ' The two axes use different thresholds. Columns need more than one level

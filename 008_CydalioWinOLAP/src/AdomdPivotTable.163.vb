@@ -64,16 +64,16 @@ Partial Public Class AdomdPivotTable
                         Select Case mvarAxis
                             ' On the slicer axis no member is added and the MDX stays empty,
                             ' so no query is run.
-                            Case PivotAxisIndex.AxisSlicer
+                            Case PivotAxisIndex.Slicer
                                 mvarParserHierarchy = ParserBuilder.AxisSlicer.Hierarchies(mvarHierarchy.DimensionHierarchyName)
-                            Case PivotAxisIndex.AxisColumns
+                            Case PivotAxisIndex.AxisIndexColumn
                                 mvarParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarHierarchy.DimensionHierarchyName)
                                 ' The member is added before the rebuild so that the rebuilt
                                 ' MDX includes it.
                                 ParserBuilder.AxisColumns.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
                                 ParserBuilder.AxisColumns.RebuildAxis(mvarAxis, False)
                                 mvarMdx = mvarParserBuilder.MDX
-                            Case PivotAxisIndex.AxisRows
+                            Case PivotAxisIndex.AxisIndexRow
                                 mvarParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarHierarchy.DimensionHierarchyName)
                                 ParserBuilder.AxisRows.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
                                 ParserBuilder.AxisRows.RebuildAxis(mvarAxis, False)
@@ -107,11 +107,11 @@ Partial Public Class AdomdPivotTable
                         ' Only column and row axes are rebuilt. A member on the slicer leaves
                         ' the MDX empty.
                         Select Case mvarTempAxis
-                            Case PivotAxisIndex.AxisColumns
+                            Case PivotAxisIndex.AxisIndexColumn
                                 mvarTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
                                 ParserBuilder.AxisColumns.RebuildAxis(mvarTempAxis, True)
                                 mvarMdx = mvarParserBuilder.MDX
-                            Case PivotAxisIndex.AxisRows
+                            Case PivotAxisIndex.AxisIndexRow
                                 mvarTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
                                 ParserBuilder.AxisRows.RebuildAxis(mvarTempAxis, True)
                                 mvarMdx = mvarParserBuilder.MDX
@@ -131,14 +131,14 @@ Partial Public Class AdomdPivotTable
                     ' No NullAxis check is needed here, because only the column and row cases
                     ' act. Any other axis leaves the MDX empty.
                     Select Case mvarNewTempAxis
-                        Case PivotAxisIndex.AxisColumns
+                        Case PivotAxisIndex.AxisIndexColumn
                             mvarNewTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
                             ' The member is removed before the rebuild so that the new MDX no
                             ' longer refers to it.
                             ParserBuilder.AxisColumns.RemoveCalculatedMember(mvarNewTempCalculatedMember)
                             ParserBuilder.AxisColumns.RebuildAxis(mvarNewTempAxis, True)
                             mvarMdx = mvarParserBuilder.MDX
-                        Case PivotAxisIndex.AxisRows
+                        Case PivotAxisIndex.AxisIndexRow
                             mvarNewTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
                             ParserBuilder.AxisRows.RemoveCalculatedMember(mvarNewTempCalculatedMember)
                             ParserBuilder.AxisRows.RebuildAxis(mvarNewTempAxis, True)

@@ -69,7 +69,7 @@ Partial Public Class AdomdPivotTable
         Dim innerFunctionNode As Xml.XmlNode
         Dim rootInnerFunction As ParserFunction
 
-        axisLevelNode = MyPivotQuery.GetAxisMembersNode(PivotAxisIndex.AxisRows)
+        axisLevelNode = MyPivotQuery.GetAxisMembersNode(PivotAxisIndex.AxisIndexRow)
 
         If axisLevelNode Is Nothing Then
             Return False
@@ -526,14 +526,14 @@ Partial Public Class AdomdPivotTable
 
         ' Inner functions for the whole axis are added only after root functions exist. Nodes not
         ' named InnerFunction are ignored.
-        rowAxisNode = MyPivotQuery.GetAxisFunctionsNode(PivotAxisIndex.AxisRows)
+        rowAxisNode = MyPivotQuery.GetAxisFunctionsNode(PivotAxisIndex.AxisIndexRow)
 
         If rowAxisNode IsNot Nothing AndAlso rowAxisNode.ChildNodes IsNot Nothing AndAlso rowAxisNode.ChildNodes.Count > 0 Then
             For Each innerFunctionNode In rowAxisNode.ChildNodes
                 If innerFunctionNode.Name = "InnerFunction" Then
                     ' CreateInstance may return Nothing for a node it cannot resolve against this
                     ' cube. Such entries are skipped.
-                    rootInnerFunction = ParserFunction.CreateInstance(innerFunctionNode, Me.Cube, PivotAxisIndex.AxisRows)
+                    rootInnerFunction = ParserFunction.CreateInstance(innerFunctionNode, Me.Cube, PivotAxisIndex.AxisIndexRow)
                     If Not rootInnerFunction Is Nothing Then
                         MyParser.InnerFunctions.Add(rootInnerFunction)
                     End If
@@ -541,7 +541,7 @@ Partial Public Class AdomdPivotTable
             Next
         End If
 
-        hierarchizeAxisNode = MyPivotQuery.GetAxisHierarchiesNode(PivotAxisIndex.AxisRows)
+        hierarchizeAxisNode = MyPivotQuery.GetAxisHierarchiesNode(PivotAxisIndex.AxisIndexRow)
 
         If hierarchizeAxisNode IsNot Nothing AndAlso hierarchizeAxisNode.ChildNodes IsNot Nothing AndAlso hierarchizeAxisNode.ChildNodes.Count > 0 Then
             Dim parserhierarchy As ParserHierarchy
@@ -578,7 +578,7 @@ Partial Public Class AdomdPivotTable
 
                                 If properties IsNot Nothing AndAlso properties.Count > 0 Then
                                     For Each focusmember In properties
-                                        ifn = ParserFunction.CreateInstance(focusmember, Me.Cube, PivotAxisIndex.AxisRows)
+                                        ifn = ParserFunction.CreateInstance(focusmember, Me.Cube, PivotAxisIndex.AxisIndexRow)
                                         If Not ifn Is Nothing Then
                                             parserhierarchy.InnerFunctions.Add(ifn)
                                         End If
@@ -643,7 +643,7 @@ Partial Public Class AdomdPivotTable
         mvarParserBuilder.Parser.SetConnection(Me.Connection)
         mvarParserBuilder.Parser.SetCatalog(Me.Catalog)
         mvarParserBuilder.Parser.SetCubeName(Me.CubeName)
-        mvarParserBuilder.Parser.BuildAxis(PivotAxisIndex.AxisRows, False)
+        mvarParserBuilder.Parser.BuildAxis(PivotAxisIndex.AxisIndexRow, False)
 
         Return True
 

@@ -27,7 +27,7 @@ Partial Public Class AdomdPivotTable
             Dim jMembers As MemberCollection.Enumerator
 
             Select Case MyPivotAxisIndex
-                Case Cydalio.Olap.Data.PivotAxisIndex.AxisColumns
+                Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
                     mvarColumnsAxis = Nothing
 
                     ' A cell set can hold fewer axes than the pivot shows, so axis 0 is read only
@@ -84,7 +84,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
 
-                Case Cydalio.Olap.Data.PivotAxisIndex.AxisRows
+                Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
                     mvarRowsAxis = Nothing
 
                     ' A query with only columns returns a single axis, so rows are read only when
@@ -186,9 +186,9 @@ Partial Public Class AdomdPivotTable
         ' The parser keeps selections per axis, so the hierarchy is looked up in the collection
         ' for the axis it is on.
         Select Case Axis
-            Case Cydalio.Olap.Data.PivotAxisIndex.AxisColumns
+            Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
                 ParserHierarchy = Me.ParserBuilder.Columns.Hierarchies.Item(ResultHierarchy.UniqueName)
-            Case Cydalio.Olap.Data.PivotAxisIndex.AxisRows
+            Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
                 ParserHierarchy = Me.ParserBuilder.Rows.Hierarchies.Item(ResultHierarchy.UniqueName)
         End Select
 

@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
                 parentCube = CType(CurrentCube, Cube)
                 ' The clicked member becomes a filter with axis index Filter, using the level it
                 ' belongs to in the current cube.
-                pLevel = New PivotMember(mmBreakAtMember.UniqueName, mmBreakAtMember.Caption, PivotAxisIndex.Filter, AdomdHelper.GetParentLevel(parentCube, mmBreakAtMember))
+                pLevel = New PivotMember(mmBreakAtMember.UniqueName, mmBreakAtMember.Caption, PivotAxisIndex.AxisIndexFilter, AdomdHelper.GetParentLevel(parentCube, mmBreakAtMember))
                 PivotDefinition.Filters.Items.Add(New ParserObject(pLevel))
                 PivotDefinition.Filters.IsDirty = True
 

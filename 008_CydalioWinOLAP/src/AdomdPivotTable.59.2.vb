@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable
                             Case "Measures"
                                 AxisIndex = Me.GetTableAxisIndex(SelectedMember)
                                 Select Case AxisIndex
-                                    Case PivotAxisIndex.AxisColumn
+                                    Case PivotAxisIndex.AxisIndexColumn
                                         SelectedMDX = Me.DrillDownColumnMember("", SelectedMember)
                                     Case PivotAxisIndex.AxisRow
                                         SelectedMDX = Me.DrillDownRowMember("", SelectedMember)
@@ -58,7 +58,7 @@ Partial Public Class AdomdPivotTable
                                 AxisIndex = Me.GetTableAxisIndex(SelectedMember)
 
                                 Select Case AxisIndex
-                                    Case PivotAxisIndex.AxisColumn
+                                    Case PivotAxisIndex.AxisIndexColumn
                                         lstParser = Me.Table.ColumnAxis.Parser.Hierarchy(SelectedHierarchy.Name)
                                     Case PivotAxisIndex.AxisRow
                                         lstParser = Me.Table.RowAxis.Parser.Hierarchy(SelectedHierarchy.Name)

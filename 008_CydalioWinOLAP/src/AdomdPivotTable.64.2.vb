@@ -71,7 +71,7 @@ Partial Public Class AdomdPivotTable
         localAxisIndex = Me.GetTableAxisIndex(localParentHierarchy)
         ' A hierarchy on the page axis has no row or column to take the new member, so nothing
         ' is added.
-        If localAxisIndex = Cydalio.Olap.Data.PivotAxisIndex.PageAxis Then Exit Sub
+        If localAxisIndex = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages Then Exit Sub
 
         localCustomExpression = String.Empty
         Select Case localAxisIndex
@@ -169,7 +169,7 @@ Partial Public Class AdomdPivotTable
         localCalculatedMember.MemberType = Cydalio.Connectors.Olap.CalculatedMemberType.SingleMember
 
         If localCalculatedMember Is Nothing Then Exit Sub
-        If localAxisIndex = Cydalio.Olap.Data.PivotAxisIndex.PageAxis Then Exit Sub
+        If localAxisIndex = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages Then Exit Sub
 
         Dim localParent As Cydalio.OlapParser.ParserHierarchy = Nothing
 

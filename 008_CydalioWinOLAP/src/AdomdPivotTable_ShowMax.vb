@@ -29,7 +29,7 @@ Partial Public Class AdomdPivotTable
         ' down each column. On the Rows axis the roles swap: one Max row per measure, or one
         ' shared Max column.
         Select Case Me.MeasureAxis
-            Case PivotAxisIndex.Filter, PivotAxisIndex.None, PivotAxisIndex.Columns
+            Case PivotAxisIndex.AxisIndexFilter, PivotAxisIndex.None, PivotAxisIndex.Columns
                 ' Plain Max is handled as MaxLastColumn here, and as MaxLastRow on the Rows axis.
                 If MyMode = PivotShowMode.Max OrElse MyMode = PivotShowMode.MaxLastColumn Then
                     Dim MaxStyle As CellStyle = Me.GetStyle(PivotTableStyles.MaxLastColumn)

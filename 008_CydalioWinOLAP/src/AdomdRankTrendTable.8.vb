@@ -626,7 +626,7 @@ Partial Public Class AdomdRankTrendTable
         Try
 
             ' Filters are optional. Exit Try leaves RSDataFilters unset and parsing continues.
-            Dim FilteNodes As Xml.XmlNode = MyPivotQuery.SelectSingleNode(PivotAxisIndex.Filters)
+            Dim FilteNodes As Xml.XmlNode = MyPivotQuery.SelectSingleNode(PivotAxisIndex.AxisIndexFilter)
 
             If FilteNodes Is Nothing Then
 

@@ -50,7 +50,7 @@ Partial Public Class AdomdPivotTable
             ' Returns the hierarchy currently associated with the sort-menu.
             With Me
                 Select Case tblAxis
-                    Case PivotAxisIndex.ColumnsAxis
+                    Case PivotAxisIndex.ColumnAxis
                         pHier = .GetColumnAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         ' Both text arguments get the same quoted caption-with-key, and the
                         ' level passed is the member's parent level.
@@ -63,7 +63,7 @@ Partial Public Class AdomdPivotTable
                         ' old query.
                         .QueryParser.ColumnsAxis.Refresh(tblAxis, False)
                         mdx = .mvarParserBuilder.GetMdx()
-                    Case PivotAxisIndex.RowsAxis
+                    Case PivotAxisIndex.RowAxis
                         pHier = .GetRowAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         pHier.ExpandToMember(New PivotMember(OlapHelper.QuoteCaptionWithKey(mbr),
                                                              OlapHelper.QuoteCaptionWithKey(mbr),
@@ -147,7 +147,7 @@ Partial Public Class AdomdPivotTable
             ' Returns the hierarchy currently associated with the sort-menu.
             With Me
                 Select Case tblAxis
-                    Case PivotAxisIndex.ColumnsAxis
+                    Case PivotAxisIndex.ColumnAxis
                         pHier = .GetColumnAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         lvlAxis = New PivotMember(OlapHelper.QuoteCaptionWithKey(mbr),
                                                   OlapHelper.QuoteCaptionWithKey(mbr),
@@ -163,7 +163,7 @@ Partial Public Class AdomdPivotTable
                         ' updated axis.
                         .QueryParser.ColumnsAxis.Refresh(tblAxis, False)
                         mdx = .mvarParserBuilder.GetMdx()
-                    Case PivotAxisIndex.RowsAxis
+                    Case PivotAxisIndex.RowAxis
                         pHier = .GetRowAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         lvlAxis = New PivotMember(OlapHelper.QuoteCaptionWithKey(mbr),
                                                   OlapHelper.QuoteCaptionWithKey(mbr),
@@ -237,7 +237,7 @@ Partial Public Class AdomdPivotTable
             ' Returns the hierarchy currently associated with the sort-menu.
             With Me
                 Select Case tblAxis
-                    Case PivotAxisIndex.ColumnsAxis
+                    Case PivotAxisIndex.ColumnAxis
                         pHier = .GetColumnAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         lvlAxis = New PivotMember(OlapHelper.QuoteCaptionWithKey(mbr),
                                                   OlapHelper.QuoteCaptionWithKey(mbr),
@@ -249,7 +249,7 @@ Partial Public Class AdomdPivotTable
                         pHier.ExpandSetToLevel(lvlAxis, False)
                         .QueryParser.ColumnsAxis.Refresh(tblAxis, False)
                         mdx = .mvarParserBuilder.GetMdx()
-                    Case PivotAxisIndex.RowsAxis
+                    Case PivotAxisIndex.RowAxis
                         pHier = .GetRowAxisHierarchy(.SelectedCube.GetHierarchy(mbr))
                         lvlAxis = New PivotMember(OlapHelper.QuoteCaptionWithKey(mbr),
                                                   OlapHelper.QuoteCaptionWithKey(mbr),

@@ -41,7 +41,7 @@ Partial Public Class AdomdPivotTable
                         ' code falls through with pgObj still Nothing and exits without running a
                         ' query.
                         If pchHier.IsParentChild Then
-                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Undefined)
+                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                                 Me.ParserQuery.RowAxis.AddRange(pgSet)
                                 ' The axis is refreshed after the range is added so the MDX built
@@ -99,7 +99,7 @@ Partial Public Class AdomdPivotTable
                         pgSet = New Cydalio.OlapParser.ParserObjects
                         ' A ParserHierarchy that is already on an axis always goes through member
                         ' selection, whether or not it is parent-child.
-                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Undefined)
+                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                             Me.ParserQuery.RowAxis.AddRange(pgSet)
                             Me.ParserQuery.RowAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
@@ -144,7 +144,7 @@ Partial Public Class AdomdPivotTable
                         If pchHier.IsParentChild Then
                             ' Passes Undefined for rows and columns; the point-of-view branch
                             ' passes Page instead.
-                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Undefined)
+                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                                 Me.ParserQuery.ColumnAxis.AddRange(pgSet)
                                 Me.ParserQuery.ColumnAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
@@ -195,7 +195,7 @@ Partial Public Class AdomdPivotTable
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
                         pchHier = DirectCast(MyDataObject, Cydalio.OlapParser.ParserHierarchy).Hierarchy
                         pgSet = New Cydalio.OlapParser.ParserObjects
-                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Undefined)
+                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                             Me.ParserQuery.ColumnAxis.AddRange(pgSet)
                             Me.ParserQuery.ColumnAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
@@ -320,7 +320,7 @@ Partial Public Class AdomdPivotTable
                         pchHier = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Hierarchy)
                         If pchHier.IsParentChild Then
                             ' Passes Page so the member pick applies to the point-of-view axis.
-                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Page)
+                            pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                                 Me.ParserQuery.PovAxis.AddRange(pgSet)
                                 ' The point-of-view axis is validated against the cube instead of
@@ -372,7 +372,7 @@ Partial Public Class AdomdPivotTable
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
                         pchHier = DirectCast(MyDataObject, Cydalio.OlapParser.ParserHierarchy).Hierarchy
                         pgSet = New Cydalio.OlapParser.ParserObjects
-                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.Page)
+                        pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                             Me.ParserQuery.PovAxis.AddRange(pgSet)
                             Me.ParserQuery.PovAxis.Validate(Me.Cube, True)
