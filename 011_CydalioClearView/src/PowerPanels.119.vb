@@ -40,7 +40,7 @@ Partial Public Class PowerPanels
             AddIcon(oIconPowerPanels24, Me.ImageList32)
         End Using
         ' Index 0 is valid only because the list was just cleared and this is its first entry.
-        Me.rbtnPowerPanels.LargeImage = Me.ImageList32.Images(0)
+        Me.RBActivatePowerPanel.LargeImage = Me.ImageList32.Images(0)
 
         ' OlapReport32, NewSqlReport32 and NewReport32 fill indices 1, 3 and 4 and no button here
         ' takes them. They still must stay, since dropping one moves Cube32 and RSExplorer32 off 5
@@ -79,7 +79,7 @@ Partial Public Class PowerPanels
         ' buttons share index 2.
         Me.RBNewReportOlap.LargeImage = Me.ImageList32.Images(2)
         Me.RBNewReportOlap1.LargeImage = Me.ImageList32.Images(2)
-        Me.rbtnCube.LargeImage = Me.ImageList32.Images(5)
+        Me.RSBCubeExplorer.LargeImage = Me.ImageList32.Images(5)
         Me.RBReportingServices.LargeImage = Me.ImageList32.Images(6)
 
         ' The five simulation icons take indices 7 to 11 in the order loaded, and no button gets
@@ -238,7 +238,7 @@ Partial Public Class PowerPanels
         Using oIconChart3D As New System.Drawing.Icon(oIconStream)
             AddIcon(oIconChart3D, Me.ImageList32)
         End Using
-        Me.rbtnChart3D.LargeImage = Me.ImageList32.Images(30)
+        Me.RSBPivotGraph3D.LargeImage = Me.ImageList32.Images(30)
 
         ' Table styles:
         oIconStream = oAss.GetManifestResourceStream("TableStyle_1.ico")

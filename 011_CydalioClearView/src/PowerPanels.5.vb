@@ -200,4 +200,10 @@ Partial Public Class PowerPanels
         MyBase.Dispose(disposing)
     End Sub
 
+    ''' <summary>
+    ''' Shows the conditional formatting explorer.
+    ''' </summary>
+    Private Sub OnShowConditionalExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.ShowExplorer(Me.ConditionalExplorer)
+    End Sub
 End Class

@@ -3227,9 +3227,59 @@ Partial Class PowerPanels
         Me.rnbRotationZ.Text = "Rotation Z"
         Me.RGGraph3DProjections.Items.Add(Me.rnbRotationZ)
         AddHandler Me.rnbRotationZ.ValueChanged, AddressOf Me.OnGraph3DEffects
+        ' The explorer buttons whose large images PrepareIcons32 collects (blank placeholders).
+        Me.RBDistributionExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
+        '
+        'rbtnConditionalExplorer
+        '
+        Me.rbtnConditionalExplorer = New C1.Win.C1Ribbon.RibbonButton()
+        Me.rbtnConditionalExplorer.Name = "rbtnConditionalExplorer"
+        Me.rbtnConditionalExplorer.Text = "Conditional Explorer"
+        Me.rbtnConditionalExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
+        Me.rbtnConditionalExplorer.SmallImage = New System.Drawing.Bitmap(16, 16)
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.rbtnConditionalExplorer)
+        AddHandler Me.rbtnConditionalExplorer.Click, AddressOf Me.OnShowConditionalExplorer
+        '
+        'picExtraImage1
+        '
+        Me.picExtraImage1 = New System.Windows.Forms.PictureBox()
+        Me.picExtraImage1.Name = "picExtraImage1"
+        Me.picExtraImage1.Image = New System.Drawing.Bitmap(16, 16)
+        Me.picExtraImage1.Visible = False
+        Me.Controls.Add(Me.picExtraImage1)
+        '
+        'picExtraImage2
+        '
+        Me.picExtraImage2 = New System.Windows.Forms.PictureBox()
+        Me.picExtraImage2.Name = "picExtraImage2"
+        Me.picExtraImage2.Image = New System.Drawing.Bitmap(16, 16)
+        Me.picExtraImage2.Visible = False
+        Me.Controls.Add(Me.picExtraImage2)
+        '
+        'picExtraImage3
+        '
+        Me.picExtraImage3 = New System.Windows.Forms.PictureBox()
+        Me.picExtraImage3.Name = "picExtraImage3"
+        Me.picExtraImage3.Image = New System.Drawing.Bitmap(16, 16)
+        Me.picExtraImage3.Visible = False
+        Me.Controls.Add(Me.picExtraImage3)
+        '
+        'rbtnSegmentationExplorer
+        '
+        Me.rbtnSegmentationExplorer = New C1.Win.C1Ribbon.RibbonButton()
+        Me.rbtnSegmentationExplorer.Name = "rbtnSegmentationExplorer"
+        Me.rbtnSegmentationExplorer.Text = "Segmentation Explorer"
+        Me.rbtnSegmentationExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
+        Me.rbtnSegmentationExplorer.SmallImage = New System.Drawing.Bitmap(16, 16)
+        Me.RGSegmentationAnalysisSettings.Items.Add(Me.rbtnSegmentationExplorer)
     End Sub
 
 #End Region
+    Friend WithEvents rbtnSegmentationExplorer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents rbtnConditionalExplorer As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents picExtraImage1 As System.Windows.Forms.PictureBox
+    Friend WithEvents picExtraImage2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picExtraImage3 As System.Windows.Forms.PictureBox
     Friend WithEvents rnbShapeCornerRadius As C1.Win.C1Ribbon.RibbonNumericBox
     Friend WithEvents rnbShapeBorderWidth As C1.Win.C1Ribbon.RibbonNumericBox
     Friend WithEvents rnbShapeAngle As C1.Win.C1Ribbon.RibbonNumericBox
