@@ -69,9 +69,9 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
-                            Dim FieldLevel As Level = AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)
+                            Dim FieldLevel As Level = AdomdHelper.GetParentLevel(Cube, SelectedMember)
                             ' If the member's level cannot be found in CurrentCube, nothing is
                             ' added.
                             If FieldLevel IsNot Nothing Then
@@ -159,8 +159,8 @@ Partial Public Class AdomdPivotTable
                             Dim FirstMember As AdomdClient.Member = SelectedMembers(0)
                             Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(FirstMember)
                             If TableAxisIndex <> PivotAxisIndex.NONE Then
-                                Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, FirstMember)
-                                Dim FieldLevel As Level = AdomdHelper.GetParentLevel(CurrentCube, FirstMember)
+                                Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, FirstMember)
+                                Dim FieldLevel As Level = AdomdHelper.GetParentLevel(Cube, FirstMember)
                                 If FieldLevel IsNot Nothing Then
                                     Dim FieldMembersObject As New ParserObjects
                                     For Each SelectedMember As AdomdClient.Member In SelectedMembers
@@ -193,7 +193,7 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Dim FieldCalculatedMembers As CalculatedMembers = Nothing
                             Select Case TableAxisIndex
@@ -332,7 +332,7 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             ' DimensionMembers is used only for its count. Hiding the only member
                             ' shown removes the whole hierarchy from the axis, so no hierarchy is
@@ -347,7 +347,7 @@ Partial Public Class AdomdPivotTable
                                         MDXQuery = mvarParserBuilder.BuildQuery()
                                     Else
                                         FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                        FieldHierarchyObject.RemoveMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)))
+                                        FieldHierarchyObject.RemoveMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)))
                                         ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                         MDXQuery = mvarParserBuilder.BuildQuery()
                                     End If
@@ -358,7 +358,7 @@ Partial Public Class AdomdPivotTable
                                         MDXQuery = mvarParserBuilder.BuildQuery()
                                     Else
                                         FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                        FieldHierarchyObject.RemoveMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)))
+                                        FieldHierarchyObject.RemoveMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)))
                                         ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
                                         MDXQuery = mvarParserBuilder.BuildQuery()
                                     End If
@@ -446,26 +446,26 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Select Case TableAxisIndex
                                 Case PivotAxisIndex.COLUMNS
                                     FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
                                     ' The second argument True drills down. NavigateDrillUp passes
                                     ' False on the same call.
-                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), True)
+                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), True)
                                     ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                                 Case PivotAxisIndex.ROWS
                                     FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), True)
+                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), True)
                                     ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                             End Select
                             ' If neither axis case produced a query, the drill-down query is taken
                             ' from PivotLayout instead. NavigateDrillUp has no such fallback.
                             If String.IsNullOrEmpty(MDXQuery) Then
-                                MDXQuery = PivotLayout.GetDrillDownQuery(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), True)
+                                MDXQuery = PivotLayout.GetDrillDownQuery(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), True)
                             End If
                         End If
                     End If
@@ -504,17 +504,17 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Select Case TableAxisIndex
                                 Case PivotAxisIndex.COLUMNS
                                     FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), False)
+                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), False)
                                     ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                                 Case PivotAxisIndex.ROWS
                                     FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), False)
+                                    FieldHierarchyObject.DrillMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), False)
                                     ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                             End Select
@@ -558,12 +558,12 @@ Partial Public Class AdomdPivotTable
                                 Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                                 Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                                 If TableAxisIndex <> PivotAxisIndex.NONE Then
-                                    Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                                    Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                                     Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                     Select Case TableAxisIndex
                                         Case PivotAxisIndex.COLUMNS
                                             FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                            Dim ColumnMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                            Dim ColumnMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember))
                                             ' The function is attached to a new PivotMember before
                                             ' SetFunction receives it.
                                             ColumnMember.Attach(TopCountFunction)
@@ -575,7 +575,7 @@ Partial Public Class AdomdPivotTable
                                             MDXQuery = mvarParserBuilder.BuildQuery()
                                         Case PivotAxisIndex.ROWS
                                             FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                            Dim RowMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                            Dim RowMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember))
                                             RowMember.Attach(TopCountFunction)
                                             FieldHierarchyObject.SetFunction(RowMember, True, 0, "")
                                             ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
@@ -596,19 +596,19 @@ Partial Public Class AdomdPivotTable
                                 Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                                 Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                                 If TableAxisIndex <> PivotAxisIndex.NONE Then
-                                    Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                                    Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                                     Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                     Select Case TableAxisIndex
                                         Case PivotAxisIndex.COLUMNS
                                             FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                            Dim ColumnMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                            Dim ColumnMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember))
                                             ColumnMember.Attach(TopCountFunction)
                                             FieldHierarchyObject.SetFunction(ColumnMember, False, 0, "")
                                             ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                             MDXQuery = mvarParserBuilder.BuildQuery()
                                         Case PivotAxisIndex.ROWS
                                             FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                            Dim RowMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                            Dim RowMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember))
                                             RowMember.Attach(TopCountFunction)
                                             FieldHierarchyObject.SetFunction(RowMember, False, 0, "")
                                             ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
@@ -626,19 +626,19 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Select Case TableAxisIndex
                                 Case PivotAxisIndex.COLUMNS
                                     FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
                                     ' ActionDrillDown passes True and ActionDrillUp passes False
                                     ' to ActionDrill. The cases are otherwise the same.
-                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), True)
+                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), True)
                                     ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                                 Case PivotAxisIndex.ROWS
                                     FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), True)
+                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), True)
                                     ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                             End Select
@@ -679,17 +679,17 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Select Case TableAxisIndex
                                 Case PivotAxisIndex.COLUMNS
                                     FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), False)
+                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), False)
                                     ParserQuery.Columns.Rebuild(PivotAxisIndex.COLUMNS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                                 Case PivotAxisIndex.ROWS
                                     FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)), False)
+                                    FieldHierarchyObject.ActionDrill(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)), False)
                                     ParserQuery.Rows.Rebuild(PivotAxisIndex.ROWS, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                             End Select
@@ -728,17 +728,17 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
-                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                            Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                             Dim FieldHierarchyObject As ParserHierarchy = Nothing
                             Select Case TableAxisIndex
                                 Case PivotAxisIndex.COLUMNS
                                     FieldHierarchyObject = ParserQuery.Columns.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.ShowMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)))
+                                    FieldHierarchyObject.ShowMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)))
                                     ParserQuery.Columns.Rebuild(TableAxisIndex, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                                 Case PivotAxisIndex.ROWS
                                     FieldHierarchyObject = ParserQuery.Rows.Hierarchies.Item(FieldHierarchy.UniqueName)
-                                    FieldHierarchyObject.ShowMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember)))
+                                    FieldHierarchyObject.ShowMember(New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, TableAxisIndex, AdomdHelper.GetParentLevel(Cube, SelectedMember)))
                                     ParserQuery.Rows.Rebuild(TableAxisIndex, False)
                                     MDXQuery = mvarParserBuilder.BuildQuery()
                             End Select
@@ -751,12 +751,12 @@ Partial Public Class AdomdPivotTable
                         If FieldMember.Source IsNot Nothing Then
                             If FieldMember.Source.GetType Is GetType(AdomdClient.Member) Then
                                 Dim SourceMember As AdomdClient.Member = CType(FieldMember.Source, AdomdClient.Member)
-                                Dim SourceLevel As Level = AdomdHelper.GetParentLevel(CurrentCube, SourceMember)
+                                Dim SourceLevel As Level = AdomdHelper.GetParentLevel(Cube, SourceMember)
                                 Dim FieldHierarchy As Hierarchy = CType(FieldMember.Level.Hierarchy, Hierarchy)
                                 ' SourcePivotMember carries the source member's own cube level. It
                                 ' is only shown in the branch where the layout level is exactly
                                 ' one level above the deepest layout level.
-                                Dim SourcePivotMember As New PivotMember(SourceMember.UniqueName, SourceMember.Caption, FieldMember.AxisIndex, AdomdHelper.GetParentLevel(CurrentCube, SourceMember))
+                                Dim SourcePivotMember As New PivotMember(SourceMember.UniqueName, SourceMember.Caption, FieldMember.AxisIndex, AdomdHelper.GetParentLevel(Cube, SourceMember))
                                 Dim FieldHierarchyObject As ParserHierarchy = Nothing
                                 If FieldMember.Level IsNot Nothing Then
                                     If SourceLevel IsNot Nothing Then
@@ -843,18 +843,18 @@ Partial Public Class AdomdPivotTable
                         Dim SelectedMember As AdomdClient.Member = CType(MyObject, AdomdClient.Member)
                         ' The hierarchy is looked up before the axis check. It is used only when
                         ' the member is on the columns or rows axis.
-                        Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(CurrentCube, SelectedMember)
+                        Dim FieldHierarchy As Hierarchy = AdomdHelper.GetParentHeirarchy(Cube, SelectedMember)
                         Dim TableAxisIndex As PivotAxisIndex = GetTableAxisIndex(SelectedMember)
                         If TableAxisIndex <> PivotAxisIndex.NONE Then
                             ' The cube Member returned by AdomdHelper is preferred. Only when none
                             ' is found is a PivotMember tagged with the FILTERS axis added to the
                             ' slicer instead.
-                            Dim SliceMember As Member = AdomdHelper.GetMember(CurrentCube, SelectedMember)
+                            Dim SliceMember As Member = AdomdHelper.GetMember(Cube, SelectedMember)
                             If SliceMember IsNot Nothing Then
                                 ParserQuery.Slicer.Objects.Add(New ParserObject(SliceMember))
                                 ParserQuery.Slicer.Refresh(True)
                             Else
-                                Dim SlicePivotMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, PivotAxisIndex.AxisIndexFilter, AdomdHelper.GetParentLevel(CurrentCube, SelectedMember))
+                                Dim SlicePivotMember As New PivotMember(SelectedMember.UniqueName, SelectedMember.Caption, PivotAxisIndex.AxisIndexFilter, AdomdHelper.GetParentLevel(Cube, SelectedMember))
                                 ParserQuery.Slicer.Objects.Add(New ParserObject(SlicePivotMember))
                                 ParserQuery.Slicer.Refresh(True)
                             End If

@@ -34,7 +34,7 @@ Partial Public Class AdomdPivotTable
         If mmi.Tag.GetType IsNot GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then Exit Sub
         mcompare = CType(mmi.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
 
-        cube = CType(Me.CurrentCube, Cydalio.Connectors.Olap.Cube)
+        cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
         hinsert = AdomdHelper.GetParentHeirarchy(cube, mcompare)
         If hinsert Is Nothing Then Exit Sub
         sobjmToAdd = New OlapParser.ParserObjects

@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable
         Try
             ' The grid is cleared before the checks, so a missing or axis-less cell set leaves
             ' an empty grid rather than the previous results.
-            ClearGrid()
+            GridCommon.ClearGrid(Me)
 
             If mvarCellSet Is Nothing Then Exit Sub
 
@@ -127,7 +127,7 @@ Partial Public Class AdomdPivotTable
                                 mRowLabel = ""
 
                                 mRowMember = CType(GetUserData(lHeaderRows, lCol), Microsoft.AnalysisServices.AdomdClient.Member)
-                                mCube = CType(CurrentCube, Cydalio.Connectors.Olap.Cube)
+                                mCube = CType(Cube, Cydalio.Connectors.Olap.Cube)
                                 mParentHierarchy = AdomdHelper.GetParentHeirarchy(mCube, mRowMember)
 
                                 If mParentHierarchy IsNot Nothing Then

@@ -54,14 +54,14 @@ Partial Public Class AdomdPivotTable
                 ' An empty member set exits before anything is added to the filters.
                 If crOlapParserObject.Count <= 0 Then Exit Sub
 
-                parentCube = CType(CurrentCube, Cube)
+                parentCube = CType(Cube, Cube)
                 cHierarchy = AdomdHelper.GetParentHeirarchy(parentCube, mmBreakAtMember)
                 RowIndex = GetTableAxisIndex(mmBreakAtMember)
                 ' The axis is checked before the filter is added, so a member that is not on a
                 ' table axis leaves the filters unchanged.
                 If RowIndex = PivotAxisIndex.None Then Exit Sub
 
-                parentCube = CType(CurrentCube, Cube)
+                parentCube = CType(Cube, Cube)
                 ' The clicked member becomes a filter with axis index Filter, using the level it
                 ' belongs to in the current cube.
                 pLevel = New PivotMember(mmBreakAtMember.UniqueName, mmBreakAtMember.Caption, PivotAxisIndex.AxisIndexFilter, AdomdHelper.GetParentLevel(parentCube, mmBreakAtMember))

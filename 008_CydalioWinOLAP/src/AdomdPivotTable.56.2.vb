@@ -41,7 +41,7 @@ Partial Public Class AdomdPivotTable
                                 Return
                             End If
 
-                            objCube = CurrentCube
+                            objCube = Cube
                             objSelectedHierarchy = AdomdHelper.GetParentHeirarchy(objCube, objSelectedAdomdMember)
                             objSelectedParserHierarchy = Nothing
 
@@ -50,7 +50,7 @@ Partial Public Class AdomdPivotTable
                                     ' The parser hierarchies of an axis are keyed by the
                                     ' ModelId of the member's parent hierarchy.
                                     objSelectedParserHierarchy = CData.Column.Heirarchies.Item(objSelectedHierarchy.ModelId)
-                                    objCube = CurrentCube
+                                    objCube = Cube
                                     objSelectedParserHierarchy.ExpandAt(New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember)), True)
                                     ' The axis is cleared after the expansion is recorded on
                                     ' the parser hierarchy and before the query text is
@@ -59,7 +59,7 @@ Partial Public Class AdomdPivotTable
                                     strMdx = mvarParserBuilder.BuildMdx()
                                 Case PivotAxisIndex.Row
                                     objSelectedParserHierarchy = CData.Row.Heirarchies.Item(objSelectedHierarchy.ModelId)
-                                    objCube = CurrentCube
+                                    objCube = Cube
                                     objSelectedParserHierarchy.ExpandAt(New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember)), True)
                                     CData.Row.Clear(PivotAxisIndex.Row, False)
                                     strMdx = mvarParserBuilder.BuildMdx()
@@ -69,7 +69,7 @@ Partial Public Class AdomdPivotTable
                             ' Members.Add for the same member is run instead.
                             If String.IsNullOrEmpty(strMdx) Then
                                 strMdx = String.Empty
-                                objCube = CurrentCube
+                                objCube = Cube
                                 strMdx = Members.Add(New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember)), True)
                             End If
                         End If
@@ -127,14 +127,14 @@ Partial Public Class AdomdPivotTable
                                 Return
                             End If
 
-                            objCube = CurrentCube
+                            objCube = Cube
                             objSelectedHierarchy = AdomdHelper.GetParentHeirarchy(objCube, objSelectedAdomdMember)
                             objSelectedParserHierarchy = Nothing
 
                             Select Case intAxisIndex
                                 Case PivotAxisIndex.Column
                                     objSelectedParserHierarchy = CData.Column.Heirarchies.Item(objSelectedHierarchy.ModelId)
-                                    objCube = CurrentCube
+                                    objCube = Cube
                                     objSelectedPivotMember = New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember))
                                     objSelectedPivotMember.ApplyFunction(objAdomdFunction)
                                     ' The expansion uses the member that carries the applied
@@ -146,7 +146,7 @@ Partial Public Class AdomdPivotTable
                                     strMdx = mvarParserBuilder.BuildMdx()
                                 Case PivotAxisIndex.Row
                                     objSelectedParserHierarchy = CData.Row.Heirarchies.Item(objSelectedHierarchy.ModelId)
-                                    objCube = CurrentCube
+                                    objCube = Cube
                                     objExpandedPivotMember = New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember))
                                     objExpandedPivotMember.ApplyFunction(objAdomdFunction)
                                     objSelectedParserHierarchy.ExpandAt(objExpandedPivotMember, True, 0, "")
@@ -156,7 +156,7 @@ Partial Public Class AdomdPivotTable
 
                             If String.IsNullOrEmpty(strMdx) Then
                                 strMdx = String.Empty
-                                objCube = CurrentCube
+                                objCube = Cube
                                 ' This fallback member is built without the BottomCount
                                 ' function applied.
                                 strMdx = Members.Add(New PivotMember(objSelectedAdomdMember.getKey, objSelectedAdomdMember.ID, intAxisIndex, AdomdHelper.GetParentLevel(objCube, objSelectedAdomdMember)), True)

@@ -79,7 +79,7 @@ Partial Public Class AdomdPivotTable
                 MyLevel = Me.Query.DictionaryLevel(MyMember.LevelName)
 
                 If (MyMember.DrilledDown) Then
-                    Dim MyCube As Cube = CType(Me.CurrentCube, Cube)
+                    Dim MyCube As Cube = CType(Me.Cube, Cube)
                     Call WriteLayoutColumnParent(MyLevel.Index, I, PivotAxisIndex.Columns, MyMember, AdomdHelper.GetParentLevel(MyCube, MyMember), MyCS)
                     Call WriteLayoutColumn(MyLevel.Index, I, MyMember.Caption)
                     Me.SetCellStyle(MyLevel.Index, I, MyParentCS)

@@ -98,7 +98,7 @@ Partial Public Class AdomdPivotTable
                 End If
 
                 ' Get All the related objects 
-                mvarCurrentCube = Me.CurrentCube
+                mvarCurrentCube = Me.Cube
                 mvarHierarchy = AdomdHelper.GetParentHeirarchy(mvarCurrentCube, mvarAdomdMember)
                 mvarParserHierarchy = Nothing
 
@@ -113,7 +113,7 @@ Partial Public Class AdomdPivotTable
                         ' The member's hierarchy has to be on the column axis under its unique
                         ' name. Its parser hierarchy is used without a check.
                         mvarParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
-                        mvarCurrentCube = Me.CurrentCube
+                        mvarCurrentCube = Me.Cube
                         mvarMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                         Call mvarMember.ApplyFunction(mvarFunction)
                         Call mvarParserHierarchy.AddTopCountSet(mvarMember, True, 0, "")
@@ -129,7 +129,7 @@ Partial Public Class AdomdPivotTable
                     Case 1
 
                         mvarParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
-                        mvarCurrentCube = Me.CurrentCube
+                        mvarCurrentCube = Me.Cube
                         mvarSecondMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                         Call mvarSecondMember.ApplyFunction(mvarFunction)
                         Call mvarParserHierarchy.AddTopCountSet(mvarSecondMember, True, 0, "")
@@ -146,7 +146,7 @@ Partial Public Class AdomdPivotTable
                 mblnResult = String.IsNullOrEmpty(strMdxQuery)
                 If mblnResult Then
                     strMdxQuery = String.Empty
-                    mvarCurrentCube = Me.CurrentCube
+                    mvarCurrentCube = Me.Cube
                     strMdxQuery = CStr(Me.QueryGenerator.GetMemberQuery(New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember)), True))
                 End If
 
@@ -172,7 +172,7 @@ Partial Public Class AdomdPivotTable
                     End If
 
                     ' Get All the related objects 
-                    mvarCurrentCube = Me.CurrentCube
+                    mvarCurrentCube = Me.Cube
                     mvarAxisHierarchy = AdomdHelper.GetParentHeirarchy(mvarCurrentCube, mvarAxisAdomdMember)
                     mvarAxisParserHierarchy = Nothing
 
@@ -183,7 +183,7 @@ Partial Public Class AdomdPivotTable
                         Case 0
 
                             mvarAxisParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
-                            mvarCurrentCube = Me.CurrentCube
+                            mvarCurrentCube = Me.Cube
                             mvarMember2 = New PivotMember(mvarAxisAdomdMember.UniqueName, mvarAxisAdomdMember.Caption, mvarAxisIndex2, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAxisAdomdMember))
                             Call mvarMember2.ApplyFunction(mvarFunction)
                             Call mvarAxisParserHierarchy.AddTopPercentSet(mvarMember2, True, 0, "")
@@ -196,7 +196,7 @@ Partial Public Class AdomdPivotTable
                         Case 1
 
                             mvarAxisParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
-                            mvarCurrentCube = Me.CurrentCube
+                            mvarCurrentCube = Me.Cube
                             mvarSecondMember2 = New PivotMember(mvarAxisAdomdMember.UniqueName, mvarAxisAdomdMember.Caption, mvarAxisIndex2, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAxisAdomdMember))
                             Call mvarSecondMember2.ApplyFunction(mvarFunction)
                             Call mvarAxisParserHierarchy.AddTopPercentSet(mvarSecondMember2, True, 0, "")
@@ -211,7 +211,7 @@ Partial Public Class AdomdPivotTable
                     mblnResult = String.IsNullOrEmpty(strMdxQuery)
                     If mblnResult Then
                         strMdxQuery = String.Empty
-                        mvarCurrentCube = Me.CurrentCube
+                        mvarCurrentCube = Me.Cube
                         strMdxQuery = CStr(Me.QueryGenerator.GetMemberQuery(New PivotMember(mvarAxisAdomdMember.UniqueName, mvarAxisAdomdMember.Caption, mvarAxisIndex2, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAxisAdomdMember)), True))
                     End If
 
@@ -306,7 +306,7 @@ Partial Public Class AdomdPivotTable
             End If
 
             ' Get All the related objects 
-            mvarCurrentCube = Me.CurrentCube
+            mvarCurrentCube = Me.Cube
             mvarHierarchy = AdomdHelper.GetParentHeirarchy(mvarCurrentCube, mvarAdomdMember)
             mvarParserHierarchy = Nothing
 
@@ -319,7 +319,7 @@ Partial Public Class AdomdPivotTable
                 Case 0
 
                     mvarParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
-                    mvarCurrentCube = Me.CurrentCube
+                    mvarCurrentCube = Me.Cube
                     mvarMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                     Call mvarMember.ApplyFunction(mvarFunction)
                     ' This passes False as the second argument, where the top handler passes True.
@@ -333,7 +333,7 @@ Partial Public Class AdomdPivotTable
                 Case 1
 
                     mvarParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
-                    mvarCurrentCube = Me.CurrentCube
+                    mvarCurrentCube = Me.Cube
                     mvarSecondMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                     Call mvarSecondMember.ApplyFunction(mvarFunction)
                     Call mvarParserHierarchy.AddBottomCountSet(mvarSecondMember, False, 0, "")
@@ -350,7 +350,7 @@ Partial Public Class AdomdPivotTable
             mblnCondition = String.IsNullOrEmpty(strMdxQuery)
             If mblnCondition Then
                 strMdxQuery = String.Empty
-                mvarCurrentCube = Me.CurrentCube
+                mvarCurrentCube = Me.Cube
                 strMdxQuery = CStr(Me.QueryGenerator.GetMemberQuery(New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember)), True))
             End If
 

@@ -29,7 +29,7 @@ Partial Public Class AdomdPivotTable
         Dim SnapMembers As Data.StaticMembers
         Dim SnapShotObject As Object
 
-        ClearGrid()
+        GridCommon.ClearGrid(Me)
 
         Try
 

@@ -9,4 +9,7 @@ Partial Public Class AdomdPivotTable
     ''' <summary>The rank stability data the RSData property keeps.</summary>
     Private mvarRSData As Cydalio.BIAnalysis.RankStability.RSData
 
+    ''' <summary>The note shown over a cell, created when first asked for.</summary>
+    Private mvarCellNote As CellNote
+
 End Class

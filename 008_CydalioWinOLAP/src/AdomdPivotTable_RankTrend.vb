@@ -204,7 +204,7 @@ Partial Public Class AdomdPivotTable
             If Me.FlexChart21 IsNot Nothing Then
                 Me.FlexChart21.Reset()
             End If
-            Me.FlexChart21 = New AdomdMDXResult(CType(Me.CurrentCube, Cube))
+            Me.FlexChart21 = New AdomdMDXResult(CType(Me.Cube, Cube))
 
             Me.FlexChart21.LoadSheetData(mvarBuildQuery)
             Me.FlexChart21.ForceRefresh(True)

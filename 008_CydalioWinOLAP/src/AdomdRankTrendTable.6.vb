@@ -49,7 +49,7 @@ Partial Public Class AdomdRankTrendTable
 
         ' Redraw is resumed outside the Try, so the grid is redrawn even when drawing fails.
         SuspendGridRedraw()
-        ClearGrid()
+        GridCommon.ClearGrid(Me)
         mvarIsDrawn = False
         ResetGrid()
 
