@@ -188,7 +188,7 @@ Partial Public Class PowerPanels
             AddIcon(Ic, Me.ImageList16)
         End Using
         ' Index 30, the Excel icon, which is added directly after the comment icon.
-        Me.btnExcelDocument.Image = Me.ImageList16.Images(30)
+        Me.RBSaveAsExcel.SmallImage = Me.ImageList16.Images(30)
 
         ' These two images come from picture boxes on the form, not from resources, and take
         ' indices 31 and 32. Each picture box must already hold an image when this runs, because
@@ -645,7 +645,7 @@ Partial Public Class PowerPanels
         ' Index 34 is Olap.Cube, which was loaded well before this point. The assignment only has
         ' to come after that entry, so its place here does not matter. It does depend on exactly
         ' 34 images preceding the cube.
-        Me.btnCube.Image = Me.ImageList16.Images(34)
+        Me.RSBCubeExplorer.SmallImage = Me.ImageList16.Images(34)
 
         ' Index 120 is the graph display icon and 121 is the general KPI icon.
         IcStr = Asm.GetManifestResourceStream("Graphs.GraphDisplay.ico")

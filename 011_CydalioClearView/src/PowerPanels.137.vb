@@ -75,11 +75,11 @@ Partial Public Class PowerPanels
         ' node size unchanged, but the page is still refreshed.
         Select Case True
             Case MySender Is RBStartPageNodeSizeSmall
-                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Small
+                DCStartPage.StartPageExplorer.SPNodeSize = SPNodeSizeEnum.NodeSizeSmall
             Case MySender Is RBStartPageNodeSizeMedium
-                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Medium
+                DCStartPage.StartPageExplorer.SPNodeSize = SPNodeSizeEnum.NodeSizeMedium
             Case MySender Is RBStartPageNodeSizeLarge
-                DCStartPage.PanelViewer.NodeSize = SPNodeSizeEnum.Large
+                DCStartPage.StartPageExplorer.SPNodeSize = SPNodeSizeEnum.NodeSizeLarge
         End Select
 
         DCStartPage.Refresh()
@@ -169,20 +169,20 @@ Partial Public Class PowerPanels
         ' Office 2010 styles get white panels. Every other style uses the system control colour.
         Select Case CPRibbon.VisualStyle
             Case VisualStyle.Office2010Blue, VisualStyle.Office2010Black, VisualStyle.Office2010Silver
-                pnlExplorers.BackColor = Color.White
-                pnlCubeObjects.BackColor = Color.White
-                pnlFilter.BackColor = Color.White
-                pnlConditional.BackColor = Color.White
-                pnlSegmentation.BackColor = Color.White
-                pnlDistribution.BackColor = Color.White
+                DockingTabRight.BackColor = Color.White
+                CubeObjectsExplorer.BackColor = Color.White
+                FilterExplorer.BackColor = Color.White
+                ConditionalExplorer.BackColor = Color.White
+                SegmentationExplorer.BackColor = Color.White
+                DistributionExplorer.BackColor = Color.White
 
             Case Else
-                pnlExplorers.BackColor = SystemColors.Control
-                pnlCubeObjects.BackColor = SystemColors.Control
-                pnlFilter.BackColor = SystemColors.Control
-                pnlConditional.BackColor = SystemColors.Control
-                pnlSegmentation.BackColor = SystemColors.Control
-                pnlDistribution.BackColor = SystemColors.Control
+                DockingTabRight.BackColor = SystemColors.Control
+                CubeObjectsExplorer.BackColor = SystemColors.Control
+                FilterExplorer.BackColor = SystemColors.Control
+                ConditionalExplorer.BackColor = SystemColors.Control
+                SegmentationExplorer.BackColor = SystemColors.Control
+                DistributionExplorer.BackColor = SystemColors.Control
 
         End Select
 

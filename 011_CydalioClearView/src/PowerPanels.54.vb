@@ -74,13 +74,13 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        If e.Panel Is Nothing Then
+        If e.Header Is Nothing Then
             Return
         End If
 
         ' The same menu item objects are added again below. A ToolStripItem belongs to one
         ' ToolStrip at a time, so adding it moves it here.
-        e.Panel.HeaderContextMenu.Items.Clear()
+        e.Header.PopupMenu.Items.Clear()
 
         ' PreparePanelLinkMenus sets these flags, and the checks after it read them. They must
         ' start disabled and empty, or items from the previous panel would stay.
@@ -99,8 +99,8 @@ Partial Public Class PowerPanels
         ' New Window is offered only when a copied panel with content exists.
         MenuNewWindow.Enabled = Me.MenuPastePanel.Enabled
 
-        e.Panel.HeaderContextMenu.Items.Add(Me.MenuPastePanel)
-        e.Panel.HeaderContextMenu.Items.Add(Me.MenuPastePanelMembers)
+        e.Header.PopupMenu.Items.Add(Me.MenuPastePanel)
+        e.Header.PopupMenu.Items.Add(Me.MenuPastePanelMembers)
 
         If smartPanel.Controls.Count > 0 AndAlso Me.PanelCount > 2 Then
             ' Matches only controls whose direct base type is PivotTable. A plain PivotTable, or a
@@ -108,7 +108,7 @@ Partial Public Class PowerPanels
             If smartPanel.Controls(0).GetType().BaseType Is GetType(Cydalio.Win.OLAP.PivotTable) Then
                 pivotTable = CType(smartPanel.Controls(0), Cydalio.Win.OLAP.PivotTable)
                 If pivotTable.PivotQuery IsNot Nothing Then
-                    e.Panel.HeaderContextMenu.Items.Add(Me.MenuCopyPanelMembers)
+                    e.Header.PopupMenu.Items.Add(Me.MenuCopyPanelMembers)
                 End If
             End If
         End If
@@ -119,29 +119,29 @@ Partial Public Class PowerPanels
         Me.PreparePanelLinkMenus()
 
         If Me.MenuPanelLinks.Enabled OrElse Me.MenuPanelActions.Enabled Then
-            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            e.Panel.HeaderContextMenu.Items.Add(Me.MenuPanelLinks)
-            e.Panel.HeaderContextMenu.Items.Add(Me.MenuPanelActions)
+            e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Header.PopupMenu.Items.Add(Me.MenuPanelLinks)
+            e.Header.PopupMenu.Items.Add(Me.MenuPanelActions)
         End If
 
         ' Puts one separator before the graph group, whether one or both graph items are shown.
         If MenuRankQuadrantGraph.Enabled Then
-            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            e.Panel.HeaderContextMenu.Items.Add(MenuRankQuadrantGraph)
+            e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Header.PopupMenu.Items.Add(MenuRankQuadrantGraph)
             If MenuCurrentMemberGraph.Enabled Then
-                e.Panel.HeaderContextMenu.Items.Add(MenuCurrentMemberGraph)
+                e.Header.PopupMenu.Items.Add(MenuCurrentMemberGraph)
             End If
         ElseIf MenuCurrentMemberGraph.Enabled Then
-            e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            e.Panel.HeaderContextMenu.Items.Add(MenuCurrentMemberGraph)
+            e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            e.Header.PopupMenu.Items.Add(MenuCurrentMemberGraph)
         End If
 
-        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-        e.Panel.HeaderContextMenu.Items.Add(MenuNewWindow)
-        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-        e.Panel.HeaderContextMenu.Items.Add(MenuInsert)
-        e.Panel.HeaderContextMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-        e.Panel.HeaderContextMenu.Items.Add(Me.MenuCopyPanel)
+        e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Header.PopupMenu.Items.Add(MenuNewWindow)
+        e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Header.PopupMenu.Items.Add(MenuInsert)
+        e.Header.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+        e.Header.PopupMenu.Items.Add(Me.MenuCopyPanel)
 
         Me.MenuPastePanelMembers.Enabled = Me.MenuPastePanelMembers.Enabled AndAlso smartPanel.Controls.Count = 0
         ' Inserting is allowed only into an empty panel. Otherwise the Insert drop-down stays
@@ -172,4 +172,13 @@ Partial Public Class PowerPanels
         End If
     End Sub
 
+    ''' <summary>
+    ''' The number of panels in the current panel group (0 without one).
+    ''' </summary>
+    Private ReadOnly Property PanelCount() As Integer
+        Get
+            If Me.CurrentPanelViewer Is Nothing Then Return 0
+            Return Me.CurrentPanelViewer.SmartPanels.Count
+        End Get
+    End Property
 End Class
