@@ -133,10 +133,10 @@ Partial Public Class PowerPanels
                                 errorPanel.Controls(0).Enabled = True
                             End If
                         End If
-                        ' OnDocumentChanged is raised only while the document is not already
+                        ' The ribbon is refreshed only while the document is not already
                         ' marked as changed.
                         If Not Me.IsDocumentChanged Then
-                            Me.OnDocumentChanged()
+                            Me.InitialiseRibbon()
                         End If
                     End If
                 End If
@@ -166,7 +166,7 @@ Partial Public Class PowerPanels
                 End If
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.DataDisplayed
                 If Not Me.IsDocumentChanged Then
-                    Me.OnDocumentChanged()
+                    Me.InitialiseRibbon()
                 End If
                 ' A segmented sender gets its ribbon refresh on SegmentationExecutionFinished
                 ' instead.
