@@ -379,7 +379,7 @@ Partial Public Class AdomdPivotTable
                 ' prepared for Add.
                 If Me.HasCellNote(MyMouseRow, MyMouseCol) Then
 
-                    CellNote = CType(Me.PivotData.CellNotes.GetCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
+                    CellNote = CType(Me.PivotData.PivotCellNotes.GetCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
 
                     If CellNote IsNot Nothing Then
 

@@ -110,14 +110,14 @@ Partial Public Class AdomdPivotTable
             IsTabular = False
             ' The layout counts as tabular only when a calculated member is among the WITH
             ' members.
-            If Me.PivotData.WithMembers.Count > 0 Then
-                IsTabular = Me.PivotData.WithMembers.Contains(PivotWithMemberType.CalculatedMember)
+            If Me.PivotData.PivotWithMembers.Count > 0 Then
+                IsTabular = Me.PivotData.PivotWithMembers.Contains(PivotWithMemberType.CalculatedMember)
             End If
 
             If IsTabular Then
                 ' In tabular layout a member defined by a WITH clause is reported rather than
                 ' drilled.
-                If Me.PivotData.WithMembers.Find(varMember.UniqueName) IsNot Nothing Then
+                If Me.PivotData.PivotWithMembers.Find(varMember.UniqueName) IsNot Nothing Then
                     MyOlapCube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
                     withMember = AdomdHelper.GetMember(MyOlapCube, varMember)
                     If withMember IsNot Nothing Then
@@ -263,11 +263,11 @@ Partial Public Class AdomdPivotTable
                 Return Nothing
             End If
 
-            If Me.PivotData.CellNotes Is Nothing Then
+            If Me.PivotData.PivotCellNotes Is Nothing Then
                 Return Nothing
             End If
 
-            If Me.PivotData.CellNotes.Count <= 0 Then
+            If Me.PivotData.PivotCellNotes.Count <= 0 Then
                 Return Nothing
             End If
         ElseIf Me.QueryUsage = QueryUsageMode.NonEmptyCrossJoin Then
@@ -301,7 +301,7 @@ Partial Public Class AdomdPivotTable
         MyPivotCellNote = Nothing
 
         If Me.QueryUsage = QueryUsageMode.QueryByCrossjoin Then
-            MyPivotCellNote = Me.PivotData.CellNotes.Find(MyRow, MyColumn)
+            MyPivotCellNote = Me.PivotData.PivotCellNotes.Find(MyRow, MyColumn)
         ElseIf Me.QueryUsage = QueryUsageMode.NonEmptyCrossJoin Then
             MyPivotCellNote = Me.DisplayedData.CellNotes.Find(MyRow, MyColumn)
         End If

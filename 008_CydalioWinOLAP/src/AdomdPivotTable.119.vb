@@ -332,7 +332,7 @@ Partial Public Class AdomdPivotTable
 
                 For Each pa In Me.Grouping.Axes
                     oa = New StaticAxis
-                    For Each ph In pa.Hierarchies
+                    For Each ph In pa.PivotHierarchies
                         sh = New StaticHierarchy
                         sh.CP = CStr(ph.Hierarchy.Caption)
                         sh.DN = CStr(ph.Hierarchy.Dimension.UniqueName)

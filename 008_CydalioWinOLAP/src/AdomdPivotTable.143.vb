@@ -51,15 +51,15 @@ Partial Public Class AdomdPivotTable
             If blnIsMDTable Then
                 Return False
             End If
-            blnIsMDTable = (mvarPivotData.CellNotes Is Nothing)
+            blnIsMDTable = (mvarPivotData.PivotCellNotes Is Nothing)
             If blnIsMDTable Then
                 Return False
             End If
-            blnIsMDTable = (mvarPivotData.CellNotes.Count <= 0)
+            blnIsMDTable = (mvarPivotData.PivotCellNotes.Count <= 0)
             If blnIsMDTable Then
                 Return False
             End If
-            objCellNote = mvarPivotData.CellNotes(MyRow, MyColumn)
+            objCellNote = mvarPivotData.PivotCellNotes(MyRow, MyColumn)
         Else
             blnIsMDTable = (Me.QueryUsageMode = Solutions.QueryUsageMode.Columns)
             If blnIsMDTable Then

@@ -41,7 +41,7 @@ Partial Public Class AdomdPivotTable
 
         selectedObjects = New ParserObjects
         currentMember = Nothing
-        pivotFilter = Me.PivotData.Filters.GetFilter(MyParserFilterMember.Name)
+        pivotFilter = Me.PivotData.PivotFilters.GetFilter(MyParserFilterMember.Name)
         bMemberFound = False
         If pivotFilter IsNot Nothing AndAlso pivotFilter.Value IsNot Nothing Then
             ' Exact type check, so values of a type derived from Member are not taken as the

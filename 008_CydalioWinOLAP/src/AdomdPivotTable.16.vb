@@ -96,11 +96,11 @@ Partial Public Class AdomdPivotTable
             bHasCalculatedMembers = False
 
             ' Named sets are treated like calculated members when the axes are drawn.
-            If PivotData.WithMembers.Count > 0 Then
-                bHasCalculatedMembers = PivotData.WithMembers.ContainsType(PivotWithMemberType.CalculatedMember)
+            If PivotData.PivotWithMembers.Count > 0 Then
+                bHasCalculatedMembers = PivotData.PivotWithMembers.ContainsType(PivotWithMemberType.CalculatedMember)
 
                 If Not bHasCalculatedMembers Then
-                    bHasCalculatedMembers = PivotData.WithMembers.ContainsType(PivotWithMemberType.NamedSet)
+                    bHasCalculatedMembers = PivotData.PivotWithMembers.ContainsType(PivotWithMemberType.NamedSet)
                 End If
             End If
 

@@ -137,7 +137,7 @@ Partial Public Class AdomdPivotTable
 
         xIsCorect = MySource.PivotMeasures IsNot Nothing AndAlso MySource.PivotMeasures.Count > 0
         If xIsCorect Then
-            For Each xPivotMeasure In MySource.PivotData.Measures
+            For Each xPivotMeasure In MySource.PivotData.PivotMeasures
                 Me.PivotMeasures.Add(CloneMeasure(xPivotMeasure))
             Next
         End If

@@ -23,82 +23,82 @@ Public Partial Class AdomdPivotTable
         Dim measureIndex As Integer
 
         If Me.PivotData Is Nothing Then Exit Sub
-        If Me.PivotData.Axes Is Nothing Then Exit Sub
-        If Me.PivotData.Axes.Count <= 0 Then Exit Sub
-        If Me.PivotData.Measures.Count <= 0 Then Exit Sub
+        If Me.PivotData.PivotAxes Is Nothing Then Exit Sub
+        If Me.PivotData.PivotAxes.Count <= 0 Then Exit Sub
+        If Me.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
-        measureCount = Me.PivotData.Measures.Count
+        measureCount = Me.PivotData.PivotMeasures.Count
         rowCount = Me.PivotData.GetRowCount(True)
         colCount = Me.PivotData.GetColumnCount(True)
-        hasMeasures = Me.PivotData.Axes(0).HasMeasures
+        hasMeasures = Me.PivotData.PivotAxes(0).IsMeasuresDefined
         measureIndex = 0
 
         'Column axis
         If hasMeasures Then
-            If Me.PivotData.Axes(0).Hierarchies.Count > 0 Then
-                For Each colHier In Me.PivotData.Axes(0).Hierarchies
+            If Me.PivotData.PivotAxes(0).PivotHierarchies.Count > 0 Then
+                For Each colHier In Me.PivotData.PivotAxes(0).PivotHierarchies
                     If colHier.Dimension.IsMeasure Then measureIndex = colHier.Position
                 Next
-                Select Case Me.PivotData.MeasuresPosition
+                Select Case Me.PivotData.MeasurePosition
                     Case MeasurePositionEnum.Auto
-                        SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+                        SpanColumnHierarchies(Me.PivotData.PivotAxes(0).PivotHierarchies)
                     Case MeasurePositionEnum.Columns, MeasurePositionEnum.Rows
                         measureCount = 1
-                        SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+                        SpanColumnHierarchies(Me.PivotData.PivotAxes(0).PivotHierarchies)
                     Case MeasurePositionEnum.Both
-                        SpanColumnMeasures(Me.PivotData.Axes(0).Hierarchies, measureCount)
+                        SpanColumnMeasures(Me.PivotData.PivotAxes(0).PivotHierarchies, measureCount)
                 End Select
             End If
         Else
-            hierCount = Me.PivotData.Axes(0).Hierarchies.Count
+            hierCount = Me.PivotData.PivotAxes(0).PivotHierarchies.Count
             If hierCount = 1 Then
-                SpanColumnHierarchy(Me.PivotData.Axes(0).Hierarchies(0))
+                SpanColumnHierarchy(Me.PivotData.PivotAxes(0).PivotHierarchies(0))
             ElseIf hierCount > 1 Then
-                SpanColumnHierarchies(Me.PivotData.Axes(0).Hierarchies)
+                SpanColumnHierarchies(Me.PivotData.PivotAxes(0).PivotHierarchies)
             End If
         End If
 
         'Row axis
-        If Me.PivotData.Axes.Count <= 1 Then Exit Sub
+        If Me.PivotData.PivotAxes.Count <= 1 Then Exit Sub
 
         ' Reset, because the column-axis branch may have set measureCount to 1.
-        measureCount = Me.PivotData.Measures.Count
+        measureCount = Me.PivotData.PivotMeasures.Count
         If measureCount > 1 Then
             ' A row axis without measures counts as a single measure.
-            If Not Me.PivotData.Axes(1).HasMeasures Then measureCount = 1
+            If Not Me.PivotData.PivotAxes(1).IsMeasuresDefined Then measureCount = 1
         End If
-        hasMeasures = Me.PivotData.Axes(1).HasMeasures
+        hasMeasures = Me.PivotData.PivotAxes(1).IsMeasuresDefined
         measureIndex = 0
 
         If hasMeasures Then
             ' A row axis holding only the measures hierarchy gets no spans and no grand-total
             ' row.
-            If Me.PivotData.Axes(1).Hierarchies.Count = 1 Then Exit Sub
-            For Each rowHier In Me.PivotData.Axes(1).Hierarchies
+            If Me.PivotData.PivotAxes(1).PivotHierarchies.Count = 1 Then Exit Sub
+            For Each rowHier In Me.PivotData.PivotAxes(1).PivotHierarchies
                 If rowHier.Dimension.IsMeasure Then measureIndex = rowHier.Position
             Next
-            Select Case Me.PivotData.MeasuresPosition
+            Select Case Me.PivotData.MeasurePosition
                 Case MeasurePositionEnum.Auto
-                    SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+                    SpanRowHierarchies(Me.PivotData.PivotAxes(1).PivotHierarchies)
                 Case MeasurePositionEnum.Columns, MeasurePositionEnum.Rows
                     measureCount = 1
-                    SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+                    SpanRowHierarchies(Me.PivotData.PivotAxes(1).PivotHierarchies)
                 Case MeasurePositionEnum.Both
-                    SpanRowMeasures(Me.PivotData.Axes(1).Hierarchies, measureCount)
+                    SpanRowMeasures(Me.PivotData.PivotAxes(1).PivotHierarchies, measureCount)
             End Select
         Else
-            hierCount = Me.PivotData.Axes(1).Hierarchies.Count
+            hierCount = Me.PivotData.PivotAxes(1).PivotHierarchies.Count
             If hierCount = 1 Then
-                If Me.PivotData.Axes(1).Hierarchies(0).Levels.Count = 1 Then
-                    SpanRowHierarchy(Me.PivotData.Axes(1).Hierarchies(0))
+                If Me.PivotData.PivotAxes(1).PivotHierarchies(0).Levels.Count = 1 Then
+                    SpanRowHierarchy(Me.PivotData.PivotAxes(1).PivotHierarchies(0))
                     ' A row axis with one single-level hierarchy returns here, so it never
                     ' gets a grand-total row.
                     Exit Sub
                 Else
-                    SpanRowHierarchy(Me.PivotData.Axes(1).Hierarchies(0))
+                    SpanRowHierarchy(Me.PivotData.PivotAxes(1).PivotHierarchies(0))
                 End If
             ElseIf hierCount > 1 Then
-                SpanRowHierarchies(Me.PivotData.Axes(1).Hierarchies)
+                SpanRowHierarchies(Me.PivotData.PivotAxes(1).PivotHierarchies)
             End If
 
             'Grand total row

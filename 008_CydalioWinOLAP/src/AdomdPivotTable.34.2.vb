@@ -54,7 +54,7 @@ Partial Public Class AdomdPivotTable
             Exit Sub
         End If
 
-        tempMeasureCount = Me.PivotData.Measures.Count
+        tempMeasureCount = Me.PivotData.PivotMeasures.Count
         tempStartRow = Me.FirstDataRow
         tempStartColumn = Me.FirstDataColumn
 

@@ -43,7 +43,7 @@ Partial Public Class AdomdPivotTable
                                     ' With one hierarchy on the axis, the axis's own MDX is used
                                     ' as is. With several, every position is spelled out so each
                                     ' tuple keeps one member per hierarchy, in position order.
-                                    If Me.PivotData.Axes(0).Hierarchies.Count > 1 Then
+                                    If Me.PivotData.PivotAxes(0).PivotHierarchies.Count > 1 Then
                                         iPositions = mvarColumnsAxis.Positions.GetEnumerator
 
                                         Do While iPositions.MoveNext
@@ -77,7 +77,7 @@ Partial Public Class AdomdPivotTable
                                             MyResults.Append(")")
                                         Loop
                                     Else
-                                        MyResults.Append(Me.PivotData.Axes(0).MDX)
+                                        MyResults.Append(Me.PivotData.PivotAxes(0).MDX)
                                     End If
                                 End If
                             End If
@@ -99,7 +99,7 @@ Partial Public Class AdomdPivotTable
                                 If mvarRowsAxis.Set.Tuples.Count > 0 Then
                                     ' Same rules as for columns, applied to axis 1 of the cell set
                                     ' and of the pivot data.
-                                    If Me.PivotData.Axes(1).Hierarchies.Count > 1 Then
+                                    If Me.PivotData.PivotAxes(1).PivotHierarchies.Count > 1 Then
                                         jPositions = mvarRowsAxis.Positions.GetEnumerator
 
                                         Do While jPositions.MoveNext
@@ -129,7 +129,7 @@ Partial Public Class AdomdPivotTable
                                             MyResults.Append(")")
                                         Loop
                                     Else
-                                        MyResults.Append(Me.PivotData.Axes(1).MDX)
+                                        MyResults.Append(Me.PivotData.PivotAxes(1).MDX)
                                     End If
                                 End If
                             End If

@@ -14,8 +14,8 @@ Partial Public Class AdomdPivotTable
             Return False
         End If
 
-        If PivotData.WithMembers.Count > 0 Then
-            For Each PivotCalculatedMember In PivotData.WithMembers
+        If PivotData.PivotWithMembers.Count > 0 Then
+            For Each PivotCalculatedMember In PivotData.PivotWithMembers
                 ' This is an exact, case-sensitive match on the unique name, and the first hit
                 ' ends the search.
                 If String.Equals(PivotCalculatedMember.UniqueName, MyUniqueName) Then

@@ -52,17 +52,17 @@ Partial Public Class AdomdPivotTable
         ' missing from that axis leaves MyPivotHierarchy as Nothing, and the result stays False.
         Select Case MyAxisType
           Case PivotAxisIndex.COLUMNS
-            If Me.PivotData.Axes.Count > 0 _
-            AndAlso Me.PivotData.Axes(0).Hierarchies.Count > 0 _
+            If Me.PivotData.PivotAxes.Count > 0 _
+            AndAlso Me.PivotData.PivotAxes(0).PivotHierarchies.Count > 0 _
             Then
-              MyPivotHierarchy = CType(Me.PivotData.Axes(0).Hierarchies(MyHierarchy.UniqueName), PivotHierarchy)
+              MyPivotHierarchy = CType(Me.PivotData.PivotAxes(0).PivotHierarchies(MyHierarchy.UniqueName), PivotHierarchy)
             End If
 
           Case PivotAxisIndex.ROWS
-            If Me.PivotData.Axes.Count > 1 _
-            AndAlso Me.PivotData.Axes(1).Hierarchies.Count > 0 _
+            If Me.PivotData.PivotAxes.Count > 1 _
+            AndAlso Me.PivotData.PivotAxes(1).PivotHierarchies.Count > 0 _
             Then
-              MyPivotHierarchy = CType(Me.PivotData.Axes(1).Hierarchies(MyHierarchy.UniqueName), PivotHierarchy)
+              MyPivotHierarchy = CType(Me.PivotData.PivotAxes(1).PivotHierarchies(MyHierarchy.UniqueName), PivotHierarchy)
             End If
         End Select
 

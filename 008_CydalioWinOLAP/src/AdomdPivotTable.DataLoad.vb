@@ -347,11 +347,11 @@ Partial Public Class AdomdPivotTable
             ' Both note collections are emptied and refilled from DisplayedCellNotes, so a note
             ' that matched no displayed cell is dropped from both. Each collection receives its
             ' own Copy() of every note.
-            If mvarPivotData IsNot Nothing Then mvarPivotData.CellNotes.Clear()
+            If mvarPivotData IsNot Nothing Then mvarPivotData.PivotCellNotes.Clear()
             If DisplayedCellNotes.Count > 0 Then
                 For Each LoadedNote In DisplayedCellNotes
                     LoadedCellNotes.Add(LoadedNote.Copy())
-                    If mvarPivotData IsNot Nothing Then mvarPivotData.CellNotes.Add(LoadedNote.Copy())
+                    If mvarPivotData IsNot Nothing Then mvarPivotData.PivotCellNotes.Add(LoadedNote.Copy())
                 Next
             End If
         Catch ex As Exception
