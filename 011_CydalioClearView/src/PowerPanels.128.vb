@@ -107,7 +107,7 @@ Partial Public Class PowerPanels
                         Exit Sub
                     End If
 
-                    Me.SBPanelServer.Text = pivotCube.Connection.ServerName
+                    Me.SBPanelServer.Text = pivotCube.Server.Name
                     Me.SBPanelDatabase.Text = pivotCube.Database.Name
                     Me.SBPanelCube.Text = pivotCube.Name
                     Me.SBPanelCube.ToolTip = pivotTbl.CubeDescription
@@ -187,7 +187,7 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.SBPanelServer.Text = daxCube.Connection.ServerName
+                Me.SBPanelServer.Text = daxCube.Server.Name
                 Me.SBPanelDatabase.Text = daxCube.Database.Name
                 Me.SBPanelCube.Text = daxCube.Name
 
@@ -217,7 +217,7 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.SBPanelServer.Text = segCube.Connection.ServerName
+                Me.SBPanelServer.Text = segCube.Server.Name
                 Me.SBPanelDatabase.Text = segCube.Database.Name
                 Me.SBPanelCube.Text = segCube.Name
                 Me.SBPanelCube.ToolTip = segCntrl.CubeDescription
@@ -241,7 +241,7 @@ Partial Public Class PowerPanels
                     Exit Sub
                 End If
 
-                Me.SBPanelServer.Text = rtCube.Connection.ServerName
+                Me.SBPanelServer.Text = rtCube.Server.Name
                 Me.SBPanelDatabase.Text = rtCube.Database.Name
                 Me.SBPanelCube.Text = rtCube.Name
                 Me.SBPanelCube.ToolTip = rtTable.CubeDescription

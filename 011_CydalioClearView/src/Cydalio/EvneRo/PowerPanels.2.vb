@@ -246,7 +246,7 @@ Namespace Global.Cydalio.ClearView
                     If MyPivotGraphSetting Is Nothing Then
                         ' With no setting in the query, the form's own IPivotGraphSettings indexer
                         ' supplies the Standard graph setting.
-                        MyPivotGraphSetting = DirectCast(Me, IPivotGraphSettings)(CurrentMemberGraphType.Standard)
+                        MyPivotGraphSetting = DirectCast(Me, IPivotGraphSettings)(CurrentMemberGraphType.PowerGraph)
                     End If
 
                     ' CreateGraph may return Nothing, in which case nothing is added to the target
@@ -480,12 +480,12 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     Using MyDialogComments As New DialogComments(Me)
-                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comment
+                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comments
                         ' The dialog is shown with the sending table as its owner.
                         MyDialogComments.ShowDialog(MySender)
 
                         If MyDialogComments.DialogOk Then
-                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comments
+                            CType(MyData, PivotCellNote).Comments = MyDialogComments.Comments
                         End If
                     End Using
 
@@ -501,11 +501,11 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     Using MyDialogComments As New DialogComments(Me)
-                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comment
+                        MyDialogComments.Comments = CType(MyData, PivotCellNote).Comments
                         MyDialogComments.ShowDialog(MySender)
 
                         If MyDialogComments.DialogOk Then
-                            CType(MyData, PivotCellNote).Comment = MyDialogComments.Comments
+                            CType(MyData, PivotCellNote).Comments = MyDialogComments.Comments
                         End If
                     End Using
             End Select
