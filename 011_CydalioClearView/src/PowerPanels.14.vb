@@ -116,7 +116,7 @@ Partial Public Class PowerPanels
         End If
 
         ' This flag is read after the creation step above and passed to SetDistributionAnalysis.
-        MyIsNewDistribution = Not MyPivotMeasure.HasDistributionAnalysis
+        MyIsNewDistribution = Not MyPivotMeasure.IsDistributionDefined
 
         MyDistributionAnalysis = DirectCast(MyPivotMeasure.DistributionAnalysis, IDistributionAnalysis)
 

@@ -103,7 +103,7 @@ Partial Public Class PowerPanels
         End If
 
         For Each MyMeasure In MyMeasures
-            If MyMeasure.IsDistribution Then
+            If MyMeasure.IsDistributionDefined Then
                 MyName = MyMeasure.Caption
 
                 ' Captions over 20 characters are cut to 20 plus "...", so a 25-character caption

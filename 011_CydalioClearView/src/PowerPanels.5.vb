@@ -78,10 +78,10 @@ Partial Public Class PowerPanels
             End If
 
             ' When the measure has no icon sets, all three scope toggles stay unchecked.
-            If MyMeasure.HasIconSets Then
-                RBIconSetsNone.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.None
-                RBIconSetsSeries.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.Series
-                RBIconSetsSet.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.[Set]
+            If MyMeasure.IconSetFormattingDefined Then
+                RBIconSetsNone.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_None
+                RBIconSetsSeries.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_Series
+                RBIconSetsSet.Checked = MyMeasure.IconSets.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_Set
             End If
 
         Catch e2 As Exception
@@ -117,9 +117,9 @@ Partial Public Class PowerPanels
 
             ' The data bar scope is read back from the measure after the operation, so the toggles
             ' reflect what was actually applied.
-            RBDataBarsNone.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.None
-            RBDataBarsSeries.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.Series
-            RBDataBarsSet.Checked = MyMeasure.DataBars.AppliesTo = Olap.Data.IconSetAppliesEnum.[Set]
+            RBDataBarsNone.Checked = MyMeasure.PivotDataBar.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_None
+            RBDataBarsSeries.Checked = MyMeasure.PivotDataBar.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_Series
+            RBDataBarsSet.Checked = MyMeasure.PivotDataBar.AppliesTo = Olap.Data.IconSetAppliesEnum.ISA_Set
 
         Catch e2 As Exception
         End Try
@@ -142,9 +142,9 @@ Partial Public Class PowerPanels
         Dim MyMeasure As Olap.Data.PivotMeasure
         MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
         'Check whether the measure has databar
-        If Not MyMeasure.HasDataBars Then Exit Sub
+        If Not MyMeasure.IsDataBarDefined Then Exit Sub
         Dim MyBar As Olap.Data.PivotDataBar
-        MyBar = MyMeasure.DataBars
+        MyBar = MyMeasure.PivotDataBar
 
         If Not MySender Is Nothing Then
             Dim MyPT As PivotTable

@@ -73,7 +73,7 @@ Partial Public Class PowerPanels
         MyMeasure = Nothing
 
         For Each TempMeasure As Olap.Data.PivotMeasure In MyMeasures
-            If (TempMeasure.HasConditionalFormats) Then
+            If (TempMeasure.IsExceptionDefined) Then
 
                 ' Overwritten for each formatted measure, so the header shows the last one's
                 ' caption, while the first becomes current.
