@@ -18,8 +18,8 @@ Partial Public Class AdomdPivotTable
         RowStart = Me.FirstDataRow
         ColStart = Me.FirstDataColumn
 
-        myPivotMeasure.DataBar.Items.Clear()
-        myPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.None
+        myPivotMeasure.PivotDataBar.Items.Clear()
+        myPivotMeasure.PivotDataBar.AppliesTo = IconSetAppliesEnum.None
 
         Select Case Me.MeasureAxis
             Case PivotAxisIndex.None, PivotAxisIndex.Default, PivotAxisIndex.Columns

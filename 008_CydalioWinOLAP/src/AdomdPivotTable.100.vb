@@ -157,7 +157,7 @@ Partial Public Class AdomdPivotTable
                                     NewColumn.Index, NewColumn.Index)
                                 TitleRange.SetTitle(MyMeasure.FullName & " (% in Series)")
                                 Me.ColumnTitlesRanges.Add(TitleRange)
-                                MyCalculatedRowCol.Range = TitleRange
+                                MyCalculatedRowCol.PivotRange = TitleRange
                             End If
 
                             ' The column must be marked before the sums below, because they skip
@@ -272,7 +272,7 @@ Partial Public Class AdomdPivotTable
                                     NewColumn.Index, NewColumn.Index)
                                 TitleRange.SetTitle(MyMeasure.FullName & " (% in Series)")
                                 Me.ColumnTitlesRanges.Add(TitleRange)
-                                MyCalculatedRowCol.Range = TitleRange
+                                MyCalculatedRowCol.PivotRange = TitleRange
                             End If
 
                             ' As with the appended columns, marking must come before the sums so
@@ -364,7 +364,7 @@ Partial Public Class AdomdPivotTable
                             Me.FirstColOfTitles, ColStart - 1)
                         TitleRange.SetTitle("% In Series")
                         Me.RowTitlesRanges.Add(TitleRange)
-                        MyCalculatedRowCol.Range = TitleRange
+                        MyCalculatedRowCol.PivotRange = TitleRange
                     End If
 
                     ' Marked before the column sums so the row loops skip the new row instead of
@@ -459,7 +459,7 @@ Partial Public Class AdomdPivotTable
                             Me.FirstColOfTitles, ColStart - 1)
                         TitleRange.SetTitle("% In Series")
                         Me.RowTitlesRanges.Add(TitleRange)
-                        MyCalculatedRowCol.Range = TitleRange
+                        MyCalculatedRowCol.PivotRange = TitleRange
                     End If
 
                     ' Marked before the column sums so the row loops skip the new row instead of
@@ -596,7 +596,7 @@ Partial Public Class AdomdPivotTable
                                     Me.FirstColOfTitles, ColStart - 1)
                                 TitleRange.SetTitle(MyMeasure.FullName & " (% in Series)")
                                 Me.RowTitlesRanges.Add(TitleRange)
-                                MyCalculatedRowCol.Range = TitleRange
+                                MyCalculatedRowCol.PivotRange = TitleRange
                             End If
 
                             ' Marked before the sums so rows added for earlier measures, which
@@ -697,7 +697,7 @@ Partial Public Class AdomdPivotTable
                                     Me.FirstColOfTitles, ColStart - 1)
                                 TitleRange.SetTitle(MyMeasure.FullName & " (% in Series)")
                                 Me.RowTitlesRanges.Add(TitleRange)
-                                MyCalculatedRowCol.Range = TitleRange
+                                MyCalculatedRowCol.PivotRange = TitleRange
                             End If
 
                             ' Marked before the sums so rows inserted for earlier measures, which
@@ -784,7 +784,7 @@ Partial Public Class AdomdPivotTable
                             NewColumn.Index, NewColumn.Index)
                         TitleRange.SetTitle("% In Series")
                         Me.ColumnTitlesRanges.Add(TitleRange)
-                        MyCalculatedRowCol.Range = TitleRange
+                        MyCalculatedRowCol.PivotRange = TitleRange
                     End If
 
                     Me.Cols(MyCalculatedRowCol.Index).UserData = MyCalculatedRowCol
@@ -887,7 +887,7 @@ Partial Public Class AdomdPivotTable
                             NewColumn.Index, NewColumn.Index)
                         TitleRange.SetTitle("% In Series")
                         Me.ColumnTitlesRanges.Add(TitleRange)
-                        MyCalculatedRowCol.Range = TitleRange
+                        MyCalculatedRowCol.PivotRange = TitleRange
                     End If
 
                     Me.Cols(MyCalculatedRowCol.Index).UserData = MyCalculatedRowCol

@@ -61,7 +61,7 @@ Partial Public Class AdomdPivotTable
                         ' subclasses; rows with other UserData are kept.
                         If Me.Rows(intRow).UserData IsNot Nothing AndAlso Me.Rows(intRow).UserData.GetType Is GetType(CalculatedRowCol) Then
 
-                            If CType(Me.Rows(intRow).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Me.Rows(intRow).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 arrRowsToRemove.Add(intRow)
                             End If
 
@@ -132,7 +132,7 @@ Partial Public Class AdomdPivotTable
 
                         If Me.Cols(intCol).UserData IsNot Nothing AndAlso Me.Cols(intCol).UserData.GetType Is GetType(CalculatedRowCol) Then
 
-                            If CType(Me.Cols(intCol).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Me.Cols(intCol).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 arrColsToRemove.Add(intCol)
                             End If
 

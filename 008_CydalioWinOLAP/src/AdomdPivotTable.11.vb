@@ -38,7 +38,7 @@ Partial Public Class AdomdPivotTable
         theStartLine = FirstDataLine
         theStartColumn = FirstDataColumn
 
-        MySourceMeasure.DataBar.Databars.Clear()
+        MySourceMeasure.PivotDataBar.Databars.Clear()
 
         ' Statistics are computed only the first time and reused afterwards.
         If MySourceMeasure.DescriptiveStatistics Is Nothing Then

@@ -540,7 +540,7 @@ Partial Public Class AdomdPivotTable
                     For x = C.Index To Me.Cols.Count - 1
                         If Not (Me.Cols(x).UserData Is Nothing) AndAlso Me.Cols(x).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             CalcCol2 = CType(Me.Cols(x).UserData, CalculatedRowCol)
-                            If CalcCol2.ShowMode = PivotShowMode.Left Then
+                            If CalcCol2.PivotShowMode = PivotShowMode.Left Then
                                 For RowIndex = FirstRow To Me.Rows.Count - 1
                                     If Me.Rows(RowIndex).UserData Is Nothing Then
                                         M2 = CType(Me(RowIndex, x), PivotMeasure)
@@ -611,7 +611,7 @@ Partial Public Class AdomdPivotTable
                     For x = FirstCol To Me.Cols.Count - 1
                         If Not (Me.Cols(x).UserData Is Nothing) AndAlso Me.Cols(x).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             CalcCol2 = CType(Me.Cols(x).UserData, CalculatedRowCol)
-                            If CalcCol2.ShowMode = PivotShowMode.Right Then
+                            If CalcCol2.PivotShowMode = PivotShowMode.Right Then
                                 For RowIndex = FirstRow To Me.Rows.Count - 1
                                     If Me.Rows(RowIndex).UserData Is Nothing Then
                                         M2 = CType(Me(RowIndex, x), PivotMeasure)

@@ -59,7 +59,7 @@ Partial Public Class AdomdPivotTable
                             Range = New PivotRange(Me.HeaderStartRow, J - 1, c.Index, c.Index)
                             Range.Caption = "SparkLines " & vbCrLf & s1
                             Me.ColumnRanges.Add(Range)
-                            CalcR.Range = Range
+                            CalcR.PivotRange = Range
                         End If
                         ' A non-null UserData marks the column as calculated. Every scan below
                         ' skips such columns, so a sparkline column never feeds values into
@@ -179,7 +179,7 @@ Partial Public Class AdomdPivotTable
                             Dim newRange As New PivotRange(Me.HeaderStartRow, J - 1, leftColumn.Index, leftColumn.Index)
                             newRange.Caption = "SparkLines " & vbCrLf & captions
                             Me.ColumnRanges.Add(newRange)
-                            calc.Range = newRange
+                            calc.PivotRange = newRange
                         End If
                         Me.Cols(calc.Index).UserData = calc
                         Me.CalculatedRowCols.Add(calc)
@@ -270,7 +270,7 @@ Partial Public Class AdomdPivotTable
                         Dim newRange As New PivotRange(topRow.Index, topRow.Index, Me.HeaderStartCol, I - 1)
                         newRange.Caption = "SparkLines"
                         Me.RowRanges.Add(newRange)
-                        calc.Range = newRange
+                        calc.PivotRange = newRange
                     End If
                     Me.Rows(calc.Index).UserData = calc
                     Me.CalculatedRowCols.Add(calc)
@@ -281,7 +281,7 @@ Partial Public Class AdomdPivotTable
                         ' above, plus any Top row added by an earlier call.
                         If Not Me.Rows(rowIndex).UserData Is Nothing AndAlso Me.Rows(rowIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             Dim rowCalc As CalculatedRowCol = CType(Me.Rows(rowIndex).UserData, CalculatedRowCol)
-                            If rowCalc.ShowMode = PivotShowMode.SparkLinesTop Then
+                            If rowCalc.PivotShowMode = PivotShowMode.SparkLinesTop Then
                                 ' Each data column gets one vertical series from every
                                 ' untagged row below the new row. The series mixes whatever
                                 ' measures those cells hold, which is why it is named "Top"
@@ -350,14 +350,14 @@ Partial Public Class AdomdPivotTable
                         Dim newRange As New PivotRange(bottomRow.Index, bottomRow.Index, Me.HeaderStartCol, I - 1)
                         newRange.Caption = "SparkLines"
                         Me.RowRanges.Add(newRange)
-                        calc.Range = newRange
+                        calc.PivotRange = newRange
                     End If
                     Me.Rows(calc.Index).UserData = calc
                     Me.CalculatedRowCols.Add(calc)
                     For rowIndex As Integer = J To Me.Rows.Count - 1
                         If Not Me.Rows(rowIndex).UserData Is Nothing AndAlso Me.Rows(rowIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             Dim rowCalc As CalculatedRowCol = CType(Me.Rows(rowIndex).UserData, CalculatedRowCol)
-                            If rowCalc.ShowMode = PivotShowMode.SparkLinesBottom Then
+                            If rowCalc.PivotShowMode = PivotShowMode.SparkLinesBottom Then
                                 For colIndex As Integer = I To Me.Cols.Count - 1
                                     If Me.Cols(colIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
@@ -443,7 +443,7 @@ Partial Public Class AdomdPivotTable
                             Dim newRange As New PivotRange(bottomRow.Index, bottomRow.Index, Me.HeaderStartCol, I - 1)
                             newRange.Caption = "SparkLines " & vbCrLf & captions
                             Me.RowRanges.Add(newRange)
-                            calc.Range = newRange
+                            calc.PivotRange = newRange
                         End If
                         Me.Rows(calc.Index).UserData = calc
                         Me.CalculatedRowCols.Add(calc)
@@ -545,7 +545,7 @@ Partial Public Class AdomdPivotTable
                             Dim newRange As New PivotRange(topRow.Index, topRow.Index, Me.HeaderStartCol, I - 1)
                             newRange.Caption = "SparkLines " & vbCrLf & captions
                             Me.RowRanges.Add(newRange)
-                            calc.Range = newRange
+                            calc.PivotRange = newRange
                         End If
                         Me.Rows(calc.Index).UserData = calc
                         Me.CalculatedRowCols.Add(calc)
@@ -630,7 +630,7 @@ Partial Public Class AdomdPivotTable
                         Dim newRange As New PivotRange(Me.HeaderStartRow, J - 1, leftColumn.Index, leftColumn.Index)
                         newRange.Caption = "SparkLines"
                         Me.ColumnRanges.Add(newRange)
-                        calc.Range = newRange
+                        calc.PivotRange = newRange
                     End If
                     Me.Cols(calc.Index).UserData = calc
                     Me.CalculatedRowCols.Add(calc)
@@ -639,7 +639,7 @@ Partial Public Class AdomdPivotTable
                     For colIndex As Integer = leftColumn.Index To Me.Cols.Count - 1
                         If Not Me.Cols(colIndex).UserData Is Nothing AndAlso Me.Cols(colIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             Dim colCalc As CalculatedRowCol = CType(Me.Cols(colIndex).UserData, CalculatedRowCol)
-                            If colCalc.ShowMode = PivotShowMode.SparkLinesLeft Then
+                            If colCalc.PivotShowMode = PivotShowMode.SparkLinesLeft Then
                                 For rowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(rowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)
@@ -705,14 +705,14 @@ Partial Public Class AdomdPivotTable
                         Dim newRange As New PivotRange(Me.HeaderStartRow, J - 1, rightColumn.Index, rightColumn.Index)
                         newRange.Caption = "SparkLines"
                         Me.ColumnRanges.Add(newRange)
-                        calc.Range = newRange
+                        calc.PivotRange = newRange
                     End If
                     Me.Cols(calc.Index).UserData = calc
                     Me.CalculatedRowCols.Add(calc)
                     For colIndex As Integer = I To Me.Cols.Count - 1
                         If Not Me.Cols(colIndex).UserData Is Nothing AndAlso Me.Cols(colIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             Dim colCalc As CalculatedRowCol = CType(Me.Cols(colIndex).UserData, CalculatedRowCol)
-                            If colCalc.ShowMode = PivotShowMode.SparkLinesRight Then
+                            If colCalc.PivotShowMode = PivotShowMode.SparkLinesRight Then
                                 For rowIndex As Integer = J To Me.Rows.Count - 1
                                     If Me.Rows(rowIndex).UserData Is Nothing Then
                                         Dim cellMeasure As PivotMeasure = Me.GetCellMeasure(rowIndex, colIndex)

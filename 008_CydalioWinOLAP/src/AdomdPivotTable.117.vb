@@ -53,14 +53,14 @@ Partial Public Class AdomdPivotTable
             iColAxis = 0
             iRowAxis = 0
 
-            If ss.Axes.Count > 0 Then
+            If ss.StaticAxes.Count > 0 Then
                 ' Axis extent includes header rows and is used only to compare layouts, e.g. 3
                 ' positions with HeaderRowCount 2 gives 5.
-                iRowAxis = ss.Axes(0).Positions.Count + HeaderRowCount
-                iFirstRow = ss.Axes(0).Positions.Count
-                If ss.Axes.Count > 1 Then
-                    iColAxis = ss.Axes(1).Positions.Count + HeaderColCount
-                    iFirstCol = ss.Axes(1).Positions.Count
+                iRowAxis = ss.StaticAxes(0).Positions.Count + HeaderRowCount
+                iFirstRow = ss.StaticAxes(0).Positions.Count
+                If ss.StaticAxes.Count > 1 Then
+                    iColAxis = ss.StaticAxes(1).Positions.Count + HeaderColCount
+                    iFirstCol = ss.StaticAxes(1).Positions.Count
                 End If
             End If
 
@@ -74,7 +74,7 @@ Partial Public Class AdomdPivotTable
                         sc = CType(oCell, StaticCell)
                         sm = CType(GetStaticMembers(iRow, iCol, iFirstRow, iFirstCol, ss), StaticMembers)
                         If Not sm Is Nothing Then
-                            sc.Members = sm
+                            sc.StaticMembers = sm
                         End If
                     End If
                 Next
@@ -104,7 +104,7 @@ Partial Public Class AdomdPivotTable
                         scSnap = CType(oSnapCell, StaticCell)
                         smSnap = CType(GetStaticMembers(iSnapRow, iSnapCol, iSnapFirstRow, iSnapFirstCol, SnapShotSmartTable), StaticMembers)
                         If Not smSnap Is Nothing Then
-                            scSnap.Members = smSnap
+                            scSnap.StaticMembers = smSnap
                         End If
                     End If
                 Next

@@ -78,14 +78,14 @@ Partial Public Class AdomdPivotTable
 
             For c = 1 To nColumnHeaders
                 oCell = New SmartColumn
-                sm.Columns.Add(oCell)
+                sm.SmartColumns.Add(oCell)
             Next c
 
             For r = 1 To nRowHeaders
                 ' ReDim runs inside the loop so each row gets its own array. Reusing one array
                 ' would make every row show the same values.
                 ReDim MeasureList(nColumnHeaders - 1)
-                sm.Rows.Add(MeasureList)
+                sm.SmartRows.Add(MeasureList)
             Next r
 
             With sm
@@ -93,7 +93,7 @@ Partial Public Class AdomdPivotTable
                 If nColumnAxisMembers > 0 AndAlso nRowAxisMembers > 0 Then
                     For r = 0 To nColumnAxisMembers - 1
                         For c = 0 To nRowAxisMembers - 1
-                            .Rows(r)(c) = GetStaticMemberFromObject(Nothing, "CSM")
+                            .SmartRows(r)(c) = GetStaticMemberFromObject(Nothing, "CSM")
                         Next c
                     Next r
                 End If
@@ -106,19 +106,19 @@ Partial Public Class AdomdPivotTable
                 For Each oPosition In ColumnAxis.Positions
                     c = 0
                     For Each oTuple In oPosition.Members
-                        .Rows(c)(i) = GetStaticMemberFromObject(oTuple, "CSM")
+                        .SmartRows(c)(i) = GetStaticMemberFromObject(oTuple, "CSM")
 
                         c += 1
                         oPivotMeasure = Nothing
 
-                        If sm.Measures.Count > 0 Then oPivotMeasure = sm.Measures(oTuple.UniqueName)
+                        If sm.PivotMeasures.Count > 0 Then oPivotMeasure = sm.PivotMeasures(oTuple.UniqueName)
                         If oPivotMeasure Is Nothing AndAlso oTuple.LevelName = "[MeasuresLevel]" OrElse
                             oTuple.LevelName = "[Measures].[MeasuresLevel]" Then
 
                             oPivotMeasure = New PivotMeasure
                             oPivotMeasure.Name = oTuple.UniqueName
                             oPivotMeasure.Caption = oTuple.Caption
-                            sm.Measures.Add(oPivotMeasure)
+                            sm.PivotMeasures.Add(oPivotMeasure)
                         End If
                     Next oTuple
                     i += 1
@@ -132,7 +132,7 @@ Partial Public Class AdomdPivotTable
                         For c = 0 To RowAxis.Set.Hierarchies.Count - 1
                             ' The row-axis hierarchy captions go in the last column-header row,
                             ' just above the first row member.
-                            .Rows(nColumnAxisMembers - 1)(c) = GetStaticMemberFromObject(RowAxis.Set.Hierarchies(c), "CSM")
+                            .SmartRows(nColumnAxisMembers - 1)(c) = GetStaticMemberFromObject(RowAxis.Set.Hierarchies(c), "CSM")
                         Next c
                     End If
 
@@ -142,18 +142,18 @@ Partial Public Class AdomdPivotTable
                     For Each oPosition In RowAxis.Positions
                         i = 0
                         For Each oTuple In oPosition.Members
-                            .Rows(j)(i) = GetStaticMemberFromObject(oTuple, "RSM")
+                            .SmartRows(j)(i) = GetStaticMemberFromObject(oTuple, "RSM")
 
                             i += 1
                             oPivotMeasure = Nothing
 
-                            If sm.Measures.Count > 0 Then oPivotMeasure = sm.Measures(oTuple.UniqueName)
+                            If sm.PivotMeasures.Count > 0 Then oPivotMeasure = sm.PivotMeasures(oTuple.UniqueName)
                             If oPivotMeasure Is Nothing AndAlso oTuple.LevelName = "[MeasuresLevel]" OrElse
                                 oTuple.LevelName = "[Measures].[MeasuresLevel]" Then
                                 oPivotMeasure = New PivotMeasure
                                 oPivotMeasure.Name = oTuple.UniqueName
                                 oPivotMeasure.Caption = oTuple.Caption
-                                sm.Measures.Add(oPivotMeasure)
+                                sm.PivotMeasures.Add(oPivotMeasure)
                             End If
                         Next oTuple
                         j += 1
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
             ' If no measure was found on a visible axis, measures are looked for on the slicer
             ' (filter) axis. Here any unique name starting with "[Measures]" is also taken as a
             ' measure.
-            If sm.Measures.Count = 0 Then
+            If sm.PivotMeasures.Count = 0 Then
                 oAxis = mvarCellSet.FilterAxis
                 If Not oAxis Is Nothing Then
                     For Each oPosition In oAxis.Positions
@@ -176,7 +176,7 @@ Partial Public Class AdomdPivotTable
                                 oPivotMeasure = New PivotMeasure
                                 oPivotMeasure.Name = oTuple.UniqueName
                                 oPivotMeasure.Caption = oTuple.Caption
-                                sm.Measures.Add(oPivotMeasure)
+                                sm.PivotMeasures.Add(oPivotMeasure)
                             End If
                         Next oTuple
                     Next oPosition
@@ -192,7 +192,7 @@ Partial Public Class AdomdPivotTable
                 Select Case mvarCellSet.Axes.Count
 
                     Case 0
-                        sm.Rows(0)(0) = GetStaticMemberFromObject(mvarCellSet.Cells(0), "CSM")
+                        sm.SmartRows(0)(0) = GetStaticMemberFromObject(mvarCellSet.Cells(0), "CSM")
 
                     Case 1
                         With sm
@@ -203,7 +203,7 @@ Partial Public Class AdomdPivotTable
                             For j = 0 To nRowAxisPositions - 1
                                 c = nRowAxisMembers
                                 For i = 0 To nColumnAxisPositions - 1
-                                    .Rows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i), "CSM")
+                                    .SmartRows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i), "CSM")
                                     c += 1
                                 Next i
                                 r += 1
@@ -211,7 +211,7 @@ Partial Public Class AdomdPivotTable
                         End With
 
                     Case 2
-                        If sm.Measures.Count > 1 Then
+                        If sm.PivotMeasures.Count > 1 Then
                             With sm
                                 r = nColumnAxisMembers
                                 For j = 0 To nRowAxisPositions - 1
@@ -219,7 +219,7 @@ Partial Public Class AdomdPivotTable
                                     For i = 0 To nColumnAxisPositions - 1
                                         ' Cells(i, j) takes the column position first and then the
                                         ' row position.
-                                        .Rows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i, j), "CSM")
+                                        .SmartRows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i, j), "CSM")
                                         c += 1
                                     Next i
                                     r += 1
@@ -231,7 +231,7 @@ Partial Public Class AdomdPivotTable
                                 For j = 0 To nRowAxisPositions - 1
                                     c = nRowAxisMembers
                                     For i = 0 To nColumnAxisPositions - 1
-                                        .Rows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i, j), "CSM")
+                                        .SmartRows(r)(c) = GetStaticMemberFromObject(mvarCellSet.Cells(i, j), "CSM")
                                         c += 1
                                     Next i
                                     r += 1
@@ -247,7 +247,7 @@ Partial Public Class AdomdPivotTable
                 Select Case mvarCellSet.Axes.Count
 
                     Case 0
-                        sm.Rows(0)(0) = GetCellValue(mvarCellSet.Cells(0))
+                        sm.SmartRows(0)(0) = GetCellValue(mvarCellSet.Cells(0))
 
                     Case 1
                         With sm
@@ -255,7 +255,7 @@ Partial Public Class AdomdPivotTable
                             For j = 0 To nRowAxisPositions - 1
                                 c = nRowAxisMembers
                                 For i = 0 To nColumnAxisPositions - 1
-                                    .Rows(r)(c) = GetCellValue(mvarCellSet.Cells(i))
+                                    .SmartRows(r)(c) = GetCellValue(mvarCellSet.Cells(i))
                                     c += 1
                                 Next i
                                 r += 1
@@ -263,13 +263,13 @@ Partial Public Class AdomdPivotTable
                         End With
 
                     Case 2
-                        If sm.Measures.Count > 1 Then
+                        If sm.PivotMeasures.Count > 1 Then
                             With sm
                                 r = nColumnAxisMembers
                                 For j = 0 To nRowAxisPositions - 1
                                     c = nRowAxisMembers
                                     For i = 0 To nColumnAxisPositions - 1
-                                        .Rows(r)(c) = GetCellValue(mvarCellSet.Cells(i, j))
+                                        .SmartRows(r)(c) = GetCellValue(mvarCellSet.Cells(i, j))
                                         c += 1
                                     Next i
                                     r += 1
@@ -281,7 +281,7 @@ Partial Public Class AdomdPivotTable
                                 For j = 0 To nRowAxisPositions - 1
                                     c = nRowAxisMembers
                                     For i = 0 To nColumnAxisPositions - 1
-                                        .Rows(r)(c) = GetCellValue(mvarCellSet.Cells(i, j))
+                                        .SmartRows(r)(c) = GetCellValue(mvarCellSet.Cells(i, j))
                                         c += 1
                                     Next i
                                     r += 1
@@ -297,13 +297,13 @@ Partial Public Class AdomdPivotTable
                     For Each oPivotStyle In Me.Styles
                         ' Clone() results are added, not the pivot's own style objects. The same
                         ' applies to properties below.
-                        sm.Styles.Add(oPivotStyle.Clone())
+                        sm.PivotStyles.Add(oPivotStyle.Clone())
                     Next
                 End If
 
                 If Me.Properties.Count > 0 Then
                     For Each oPivotProperty In Me.Properties
-                        sm.Properties.Add(oPivotProperty.Clone())
+                        sm.PivotProperties.Add(oPivotProperty.Clone())
                     Next
                 End If
 
@@ -315,10 +315,10 @@ Partial Public Class AdomdPivotTable
                 If Me.Grouping.Measures.Count > 0 Then
                     ' Measures defined in the grouping replace the measures collected from the
                     ' cellset.
-                    sm.Measures.Clear()
+                    sm.PivotMeasures.Clear()
 
                     For Each oPivotMeasure In Me.Grouping.Measures
-                        sm.Measures.Add(oPivotMeasure.Clone())
+                        sm.PivotMeasures.Add(oPivotMeasure.Clone())
                     Next oPivotMeasure
                 End If
 

@@ -203,8 +203,8 @@ Partial Public Class AdomdPivotTable
         End If
 
         ' If the hierarchy has no members, nothing is cleared and the query is not re-run.
-        If Hierarchy.Members.Count > 0 Then
-            Hierarchy.Members.Clear()
+        If Hierarchy.ParserMembers.Count > 0 Then
+            Hierarchy.ParserMembers.Clear()
 
             strCommand = String.Empty
 

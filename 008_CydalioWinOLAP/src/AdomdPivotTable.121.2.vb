@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
                 dlg = New FormMemberProperties(MyPivM, InteractiveSolutions)
                 Try
                     ' The dialog starts from the properties the hierarchy already shows.
-                    dlg.CurrentMemberProperties = ParserHier.MemberProperties
+                    dlg.CurrentMemberProperties = ParserHier.ParserMemberProperties
                     dlg.ShowDialog(Me)
                     If dlg.Accepted Then
                         AddQuery = True
@@ -95,21 +95,21 @@ Partial Public Class AdomdPivotTable
                 ' replaces the whole collection.
                 Select Case True
                     Case MyMemberProperties Is Nothing
-                        If ParserHier.MemberProperties.Count <> 0 Then
-                            ParserHier.MemberProperties.Clear()
+                        If ParserHier.ParserMemberProperties.Count <> 0 Then
+                            ParserHier.ParserMemberProperties.Clear()
                         Else
                             Exit Sub
                         End If
 
                     Case MyMemberProperties.Count <= 0
-                        If ParserHier.MemberProperties.Count <> 0 Then
-                            ParserHier.MemberProperties.Clear()
+                        If ParserHier.ParserMemberProperties.Count <> 0 Then
+                            ParserHier.ParserMemberProperties.Clear()
                         Else
                             Exit Sub
                         End If
 
                     Case MyMemberProperties.Count > 0
-                        ParserHier.MemberProperties = MyMemberProperties
+                        ParserHier.ParserMemberProperties = MyMemberProperties
 
                 End Select
 

@@ -45,9 +45,9 @@ Partial Public Class AdomdPivotTable
             _StrBuilder.Append("</Data>")
             ' Meta is written only when there are static axes. It follows </Data> as a
             ' sibling, so readers must accept two top-level elements.
-            If MySmartTable.StaticAxises.Count > 0 Then
+            If MySmartTable.StaticAxes.Count > 0 Then
                 _StrBuilder.Append("<Meta>")
-                For Each _StaticAxis As StaticAxis In MySmartTable.StaticAxises
+                For Each _StaticAxis As StaticAxis In MySmartTable.StaticAxes
                     _StrBuilder.Append("<StaticAxis>")
                     For Each _StaticHierarchy As StaticHierarchy In _StaticAxis
                         _StrBuilder.Append("<StaticHierarchy>")

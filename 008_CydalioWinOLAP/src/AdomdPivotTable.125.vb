@@ -113,20 +113,20 @@ Partial Public Class AdomdPivotTable
                 For Each myPivotStyle In Me.PivotStyles
                     ' Styles and properties are appended to the new table, while measures replace
                     ' whatever Measures held.
-                    Me.mvarSmartTable.Styles.Add(myPivotStyle.Style)
+                    Me.mvarSmartTable.PivotStyles.Add(myPivotStyle.Style)
                 Next
             End If
 
             If Me.PivotProperties.Count > 0 Then
                 For Each myPivotProperty In Me.PivotProperties
-                    Me.mvarSmartTable.Properties.Add(myPivotProperty.Property)
+                    Me.mvarSmartTable.PivotProperties.Add(myPivotProperty.Property)
                 Next
             End If
 
             If Me.PivotMeasures.Count > 0 Then
-                Me.mvarSmartTable.Measures.Clear()
+                Me.mvarSmartTable.PivotMeasures.Clear()
                 For Each myPivotMeasure In Me.PivotMeasures
-                    Me.mvarSmartTable.Measures.Add(myPivotMeasure.Measure)
+                    Me.mvarSmartTable.PivotMeasures.Add(myPivotMeasure.Measure)
                 Next
             End If
 
@@ -135,7 +135,7 @@ Partial Public Class AdomdPivotTable
 
             If Me.PivotCellNotes.Count > 0 Then
                 For Each myPivotCellNote In Me.PivotCellNotes
-                    Me.mvarSmartTable.CellNotes.Add(myPivotCellNote.CellNote)
+                    Me.mvarSmartTable.PivotCellNotes.Add(myPivotCellNote.CellNote)
                 Next
                 ' Emptied after copying, so a later call adds only the notes collected again.
                 Me.PivotCellNotes.Clear()

@@ -29,10 +29,10 @@ Partial Public Class AdomdPivotTable
                     ' Each object must be a ParserHierarchy, or the cast throws.
                     Dim myParserMember As ParserHierarchy = CType(myParserObject, ParserHierarchy)
 
-                    If myParserObject.Hierarchy IsNot Nothing Then
+                    If myParserObject.ParserHierarchy IsNot Nothing Then
                         ' Skips hierarchies already in the report filters so none is added
                         ' twice.
-                        If ReportHierarchyContains(Me, myParserObject.Hierarchy.GetUniqueName) Then
+                        If ReportHierarchyContains(Me, myParserObject.ParserHierarchy.GetUniqueName) Then
                             Continue For
                         End If
                     Else

@@ -17,15 +17,15 @@ Partial Public Class AdomdPivotTable
 
         ' Saved styles replace the clone's styles only when there are some. Properties below are
         ' added without clearing.
-        If MySmartTable.Styles.Count > 0 Then
+        If MySmartTable.PivotStyles.Count > 0 Then
             smartclone.Styles.Clear()
-            For Each style As PivotStyle In MySmartTable.Styles
+            For Each style As PivotStyle In MySmartTable.PivotStyles
                 smartclone.Styles.Add(style.StyleName)
             Next
         End If
 
-        If MySmartTable.Properties.Count > 0 Then
-            For Each prop As PivotProperty In MySmartTable.Properties
+        If MySmartTable.PivotProperties.Count > 0 Then
+            For Each prop As PivotProperty In MySmartTable.PivotProperties
                 smartclone.Properties.Add(prop.Value)
             Next
         End If

@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
                 ' If the parsed axis has no hierarchy with this UniqueName, the chosen
                 ' function is dropped and the query string stays empty, so nothing runs.
                 If ParserHierarchy IsNot Nothing Then
-                    ParserHierarchy.Functions.Add(objFunction)
+                    ParserHierarchy.ParserFunctions.Add(objFunction)
                     ' Update must come before reading QueryString, or the old query would be
                     ' run again without the new function.
                     Call Me.Query.RowsAxis.Update(TargetAxis, False)
@@ -87,7 +87,7 @@ Partial Public Class AdomdPivotTable
                 ParserHierarchy = Me.Query.ColumnsAxis.Hierarchies.Item(objHierarchy.UniqueName)
 
                 If ParserHierarchy IsNot Nothing Then
-                    ParserHierarchy.Functions.Add(objFunction)
+                    ParserHierarchy.ParserFunctions.Add(objFunction)
                     Call Me.Query.ColumnsAxis.Update(TargetAxis, False)
                     MyFunctionString = mvarParserBuilder.QueryString
                 End If

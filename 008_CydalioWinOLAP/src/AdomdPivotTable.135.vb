@@ -256,7 +256,7 @@ Partial Public Class AdomdPivotTable
 
                 ' Remove is offered only when properties are already shown for this hierarchy
                 ' on that axis.
-                If NextLevel IsNot Nothing AndAlso NextLevel.MemberProperties.Count > 0 Then
+                If NextLevel IsNot Nothing AndAlso NextLevel.ParserMemberProperties.Count > 0 Then
                     removeItem = New ToolStripMenuItem("")
                     removeItem.Tag = MyMember
                     AddHandler removeItem.Click, New EventHandler(AddressOf Me.OnRemoveMemberProperties)

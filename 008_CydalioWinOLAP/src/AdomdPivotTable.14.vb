@@ -71,7 +71,7 @@ Partial Public Class AdomdPivotTable
                             ' if the measure is the base measure: = this cell belongs to the specified base measure
                             If findstring(ia, ja) IsNot Nothing Then
                                 If findstring(ia, ja).ToString.StartsWith(searchkey) Then
-                                    If String.IsNullOrEmpty(px.StyleName) = False AndAlso Styles(px.MeasureNumber) IsNot Nothing Then
+                                    If String.IsNullOrEmpty(px.Style) = False AndAlso Styles(px.MeasureNumber) IsNot Nothing Then
                                         SetCellStyle(ia, ja, Styles(px.MeasureNumber))
                                     Else
                                         SetCellStyle(ia, ja, mycellstyle)

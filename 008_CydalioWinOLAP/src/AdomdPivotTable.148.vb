@@ -141,7 +141,7 @@ Partial Public Class AdomdPivotTable
 
         ' Add new Order function for sorting.
         If sortDirection = CVSortEnum.NameBAsc OrElse sortDirection = CVSortEnum.NameBDesc OrElse sortDirection = CVSortEnum.NameAsc OrElse sortDirection = CVSortEnum.NameDesc Then
-            _hierarchy.Functions.Add(newPFunction)
+            _hierarchy.ParserFunctions.Add(newPFunction)
             Select Case qMember.AxisIndex
                 Case PivotAxisIndex.Columns
                     CurrentQueryDefinition.ColumnAxis.Update(PivotAxisIndex.Columns, False)

@@ -65,7 +65,7 @@ Partial Public Class AdomdPivotTable
                 If Me.PivotData.SelectedFilters.ContainsKey(MyParserFilterMember.Name) Then
                     If mvarParserBuilder IsNot Nothing AndAlso mvarParserBuilder.Filters.Items IsNot Nothing AndAlso mvarParserBuilder.Filters.Items.Count > 0 Then
                         For Each ParserObject As ParserObject In mvarParserBuilder.Filters.Items
-                            If ParserObject.Hierarchy.UniqueName.Equals(hierarchy.UniqueName) Then
+                            If ParserObject.ParserHierarchy.UniqueName.Equals(hierarchy.UniqueName) Then
                                 filterMember = CType(Me.Cube.FindMember(ParserObject.UniqueName), Member)
                                 If filterMember IsNot Nothing Then
                                     members.Add(filterMember)

@@ -187,10 +187,10 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                                 ' Once a single cell's text ends in "%", the measure stays
                                 ' marked as a percentage for the rest of this pass. Nothing
                                 ' here ever sets the flag back to False.
-                                If Not mvarMeasure.IsPercentage Then
+                                If Not mvarMeasure.IsPercent Then
                                     If Not String.IsNullOrEmpty(mvarCcell.FormattedValue) Then
                                         If mvarCcell.FormattedValue.Trim().EndsWith("%") Then
-                                            mvarMeasure.IsPercentage = True
+                                            mvarMeasure.IsPercent = True
                                         End If
                                     End If
                                 End If
@@ -311,10 +311,10 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
 
                                         CellPropertyRoutines.PrepareMeasureDataType(mvarTcell, mvarMeasureDef)
 
-                                        If Not mvarMeasureDef.IsPercentage Then
+                                        If Not mvarMeasureDef.IsPercent Then
                                             If Not String.IsNullOrEmpty(mvarTcell.FormattedValue) Then
                                                 If mvarTcell.FormattedValue.Trim().EndsWith("%") Then
-                                                    mvarMeasureDef.IsPercentage = True
+                                                    mvarMeasureDef.IsPercent = True
                                                 End If
                                             End If
                                         End If

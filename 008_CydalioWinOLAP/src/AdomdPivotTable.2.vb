@@ -67,7 +67,7 @@ Partial Public Class AdomdPivotTable
                    If Not RM Is Nothing AndAlso Object.Equals(RM.Tag, CM.Tag) Then
                        ' The measure's own style is looked up by its Tag, not by StyleName, and
                        ' needs both a StyleName and an entry under that Tag.
-                       If Not String.IsNullOrEmpty(RM.StyleName) AndAlso Not Me.GridProperties(RM.Tag) Is Nothing Then
+                       If Not String.IsNullOrEmpty(RM.Style) AndAlso Not Me.GridProperties(RM.Tag) Is Nothing Then
                            Me.SetFlexStyle(PRow, PCol, Me.GridProperties(RM.Tag))
                        Else
                            Me.SetFlexStyle(PRow, PCol, CS)

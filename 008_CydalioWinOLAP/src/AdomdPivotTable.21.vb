@@ -118,10 +118,10 @@ Partial Public Class AdomdPivotTable
                             'get the measure
                             Dim m As PivotMeasure = CType(Me.PivotDefinition.SelectedMeasures, List(Of PivotMeasure))(0)
                             'if the measure style is available use it for each cell style
-                            If Not Me.Styles.Item(m.StyleName) Is Nothing Then
+                            If Not Me.Styles.Item(m.Style) Is Nothing Then
                                 ' With a single measure, its named style replaces the data style
                                 ' for every cell when that style exists.
-                                s = CType(Me.Styles.Item(m.StyleName), C1.Win.C1FlexGrid.CellStyle)
+                                s = CType(Me.Styles.Item(m.Style), C1.Win.C1FlexGrid.CellStyle)
                             End If
                             Dim cel As AdomdClient.Cell
                             Dim fr, fc As Integer    'first pivot row and column
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
                                     SetCellStyle(fr, fc, s)
                                     'Use the style associated with the measure
                                     If Not m Is Nothing AndAlso Not m.KpiStatusSet Is Nothing AndAlso Not cel.Value Is Nothing Then
-                                        If Not Me.Styles.Item(m.StyleName) Is Nothing Then
+                                        If Not Me.Styles.Item(m.Style) Is Nothing Then
                                             If Not Me.KpiImageStringTable Is Nothing Then
                                                 ' -1 means no image matched. When the KPI image
                                                 ' table exists, its index set is used. Otherwise the
@@ -183,7 +183,7 @@ Partial Public Class AdomdPivotTable
                                                     ' that style.
                                                     SetCellValue(fr, fc, "")
                                                     SetCellTag(fr, fc, Me.KpiImageStringTable.StringTable.Item(StatusIndex))
-                                                    Me.Styles.Item(m.StyleName).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
+                                                    Me.Styles.Item(m.Style).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
                                                     ' s is the single measure's style when that style
                                                     ' exists, so this reapplies the style whose
                                                     ' alignment was just changed.
@@ -202,7 +202,7 @@ Partial Public Class AdomdPivotTable
                                                 If Not RowColImageIndex = -1 Then
                                                     SetCellValue(fr, fc, "")
                                                     SetCellTag(fr, fc, Me.RowColImageStringTable.StringTable.Item(RowColImageIndex))
-                                                    Me.Styles.Item(m.StyleName).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
+                                                    Me.Styles.Item(m.Style).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
                                                     SetCellStyle(fr, fc, s)
                                                 End If
                                             End If
@@ -258,18 +258,18 @@ Partial Public Class AdomdPivotTable
                                             ' The measure style replaces only the plain data style
                                             ' or a missing style. Any other style already on the
                                             ' cell is kept.
-                                            If Not Me.Styles.Item(dt.StyleName) Is Nothing Then
+                                            If Not Me.Styles.Item(dt.Style) Is Nothing Then
                                                 Dim c3 As C1.Win.C1FlexGrid.CellStyle = CType(CellStyles(fr, fc), C1.Win.C1FlexGrid.CellStyle)
                                                 If Not c3 Is Nothing Then
                                                     If String.Equals(c3.Name, s.Name) Then
-                                                        SetCellStyle(fr, fc, Me.Styles.Item(dt.StyleName))
+                                                        SetCellStyle(fr, fc, Me.Styles.Item(dt.Style))
                                                     End If
                                                 Else
-                                                    SetCellStyle(fr, fc, Me.Styles.Item(dt.StyleName))
+                                                    SetCellStyle(fr, fc, Me.Styles.Item(dt.Style))
                                                 End If
                                             End If
                                             If Not dt.KpiStatusSet Is Nothing AndAlso Not cel.Value Is Nothing Then
-                                                If Not Me.Styles.Item(dt.StyleName) Is Nothing Then
+                                                If Not Me.Styles.Item(dt.Style) Is Nothing Then
                                                     If Not Me.KpiImageStringTable Is Nothing Then
                                                         Dim StatusIndex As Integer = -1
                                                         If dt.IsKpiStatus Then
@@ -280,11 +280,11 @@ Partial Public Class AdomdPivotTable
                                                         If Not StatusIndex = -1 Then
                                                             SetCellValue(fr, fc, "")
                                                             SetCellTag(fr, fc, Me.KpiImageStringTable.StringTable.Item(StatusIndex))
-                                                            Me.Styles.Item(dt.StyleName).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
+                                                            Me.Styles.Item(dt.Style).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
                                                             ' Same image handling as the single-measure case,
                                                             ' except the style comes from this cell's own
                                                             ' measure.
-                                                            SetCellStyle(fr, fc, Me.Styles.Item(dt.StyleName))
+                                                            SetCellStyle(fr, fc, Me.Styles.Item(dt.Style))
                                                         End If
                                                     Else
                                                         'TFS9958
@@ -299,8 +299,8 @@ Partial Public Class AdomdPivotTable
                                                         If Not RowColImageIndex = -1 Then
                                                             SetCellValue(fr, fc, "")
                                                             SetCellTag(fr, fc, Me.RowColImageStringTable.StringTable.Item(RowColImageIndex))
-                                                            Me.Styles.Item(dt.StyleName).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
-                                                            SetCellStyle(fr, fc, Me.Styles.Item(dt.StyleName))
+                                                            Me.Styles.Item(dt.Style).ImageAlign = C1.Win.C1FlexGrid.ImageAlignEnum.CenterCenter
+                                                            SetCellStyle(fr, fc, Me.Styles.Item(dt.Style))
                                                         End If
                                                     End If
                                                 End If

@@ -97,7 +97,7 @@ Partial Public Class AdomdPivotTable
                 'Write the value
                 If Not MyMeasure Is Nothing AndAlso Not String.IsNullOrEmpty(MyMeasure.FormatString) Then
                     Me.SetData(MyRow, MySpanCol, Format(MySumValue, MyMeasure.FormatString))
-                ElseIf MyMeasure.IsPercentage Then
+                ElseIf MyMeasure.IsPercent Then
                     Me.SetData(MyRow, MySpanCol, FormatPercent(MySumValue, 2, TriState.UseDefault, TriState.False, TriState.True))
                 Else
                     ' This gives two decimals, a leading zero, no parentheses for negatives,
@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
                 MyRowMeasure = CType(Me.GetUserData(MyDataRow, MySpanCol), PivotMeasure)
 
                 If Not MyRowMeasure Is Nothing AndAlso MyRowMeasure.ShowTotal Then
-                    If MyRowMeasure.IsPercentage Then
+                    If MyRowMeasure.IsPercent Then
                         'Percentages are averaged
                         MyAvgValue = 0
                         MyAvgCell = Nothing
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
 
                         If Not MyRowMeasure Is Nothing AndAlso Not String.IsNullOrEmpty(MyRowMeasure.FormatString) Then
                             Me.SetData(MyDataRow, MySpanCol, Format(MyRowSumValue, MyRowMeasure.FormatString))
-                        ElseIf MyRowMeasure.IsPercentage Then
+                        ElseIf MyRowMeasure.IsPercent Then
                             Me.SetData(MyDataRow, MySpanCol, FormatPercent(MyRowSumValue, 2, TriState.UseDefault, TriState.False, TriState.True))
                         Else
                             Me.SetData(MyDataRow, MySpanCol, FormatNumber(MyRowSumValue, 2, TriState.True, TriState.False, TriState.True))

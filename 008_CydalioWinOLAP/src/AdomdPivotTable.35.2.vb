@@ -134,9 +134,9 @@ Partial Public Class AdomdPivotTable
 
                             ' Saved exceptions are added to the new measure's own exceptions
                             ' rather than replacing them.
-                            If MyPivotMeasure1.Exceptions.Count > 0 Then
-                                For Each MyPivotException In MyPivotMeasure1.Exceptions
-                                    MyPivotMeasure.Exceptions.Add(CType(MyPivotException.Clone, PivotException))
+                            If MyPivotMeasure1.PivotExceptions.Count > 0 Then
+                                For Each MyPivotException In MyPivotMeasure1.PivotExceptions
+                                    MyPivotMeasure.PivotExceptions.Add(CType(MyPivotException.Clone, PivotException))
                                 Next MyPivotException
                             End If
                             Exit For

@@ -198,7 +198,7 @@ Partial Public Class AdomdPivotTable
 
         ' With selected members, the parser's set expression is used. Otherwise the expression is
         ' built around the hierarchy's unique name.
-        If ParserHierarchy.Members.Count > 0 Then
+        If ParserHierarchy.ParserMembers.Count > 0 Then
             MySetMDX = MySetMDX & ParserHierarchy.SetMDX
         Else
             MySetMDX = MySetMDX & "{|"

@@ -67,7 +67,7 @@ Partial Public Class AdomdPivotTable
                             ' IsValid. A dimension that exists in the cube can still be
                             ' dropped here.
                             Dim Pm As New Cydalio.OlapParser.ParserObject(ColDim)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -79,7 +79,7 @@ Partial Public Class AdomdPivotTable
                         End If
                         If Hierarchy IsNot Nothing Then
                             Dim Pm As New Cydalio.OlapParser.ParserObject(Hierarchy)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -91,7 +91,7 @@ Partial Public Class AdomdPivotTable
                         End If
                         If Level IsNot Nothing Then
                             Dim Pm As New Cydalio.OlapParser.ParserObject(Level)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -104,7 +104,7 @@ Partial Public Class AdomdPivotTable
                         End If
                         If Member IsNot Nothing Then
                             Dim Pm As New Cydalio.OlapParser.ParserObject(Member)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
                             Dim Measure As Cydalio.Connectors.Olap.Measure = Me.Cube.Measures.Item(MeasureId.InnerText)
                             If Measure IsNot Nothing Then
                                 Dim Pm As New Cydalio.OlapParser.ParserObject(Measure)
-                                If Pm.IsValid Then
+                                If Pm.IsValidObject Then
                                     ParserObjects.Add(Pm)
                                 End If
                             End If
@@ -125,7 +125,7 @@ Partial Public Class AdomdPivotTable
                             Dim KPIMember As Cydalio.Connectors.Olap.KPIMember = Me.Cube.KPIMembers(KPIMemberId.InnerText)
                             If KPIMember IsNot Nothing Then
                                 Dim Pm As New Cydalio.OlapParser.ParserObject(KPIMember)
-                                If Pm.IsValid Then
+                                If Pm.IsValidObject Then
                                     ParserObjects.Add(Pm)
                                 End If
                             End If
@@ -136,7 +136,7 @@ Partial Public Class AdomdPivotTable
                             Dim NamedSet As Cydalio.Connectors.Olap.NamedSet = Me.Cube.NamedSets(True).Item(NamedSetId.InnerText)
                             If NamedSet IsNot Nothing Then
                                 Dim Pm As New Cydalio.OlapParser.ParserObject(NamedSet)
-                                If Pm.IsValid Then
+                                If Pm.IsValidObject Then
                                     ParserObjects.Add(Pm)
                                 End If
                             Else
@@ -149,7 +149,7 @@ Partial Public Class AdomdPivotTable
                         Dim CVMem As Cydalio.Connectors.Olap.CVMember = Me.GetTimeSerieCVMember(myHierarchyNode)
                         If CVMem IsNot Nothing Then
                             Dim Pm As New Cydalio.OlapParser.ParserObject(CVMem)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -164,7 +164,7 @@ Partial Public Class AdomdPivotTable
                         End If
                         If Member IsNot Nothing Then
                             Dim Pm As New Cydalio.OlapParser.ParserObject(Member)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If
@@ -191,7 +191,7 @@ Partial Public Class AdomdPivotTable
                             If Not Mdx = String.Empty Then
                                 Dim CVMdx As New Cydalio.Connectors.Olap.CVMdxMember(Hierarchy, Mdx)
                                 Dim Pm As New Cydalio.OlapParser.ParserObject(CVMdx)
-                                If Pm.IsValid Then
+                                If Pm.IsValidObject Then
                                     ParserObjects.Add(Pm)
                                 End If
                             End If
@@ -214,7 +214,7 @@ Partial Public Class AdomdPivotTable
                                 Dim CalcSet As Cydalio.Connectors.Olap.CalculatedSet = Hierarchy.CalculatedSets(True).GetItem(HierarchyNodeDimId.InnerText)
                                 If CalcSet IsNot Nothing Then
                                     Dim Pm As New Cydalio.OlapParser.ParserObject(CalcSet)
-                                    If Pm.IsValid Then
+                                    If Pm.IsValidObject Then
                                         ParserObjects.Add(Pm)
                                     End If
                                 Else
@@ -244,7 +244,7 @@ Partial Public Class AdomdPivotTable
                                     End If
 
                                     Dim Pm As New Cydalio.OlapParser.ParserObject(CalcSet)
-                                    If Pm.IsValid Then
+                                    If Pm.IsValidObject Then
                                         ParserObjects.Add(Pm)
                                     End If
                                 End If
@@ -267,7 +267,7 @@ Partial Public Class AdomdPivotTable
                                 Dim CalcMember As Cydalio.Connectors.Olap.CalculatedMember = Hierarchy.CalculatedMembers(True).GetItem(HierarchyNodeDimId.InnerText)
                                 If CalcMember IsNot Nothing Then
                                     Dim Pm As New Cydalio.OlapParser.ParserObject(CalcMember)
-                                    If Pm.IsValid Then
+                                    If Pm.IsValidObject Then
                                         ParserObjects.Add(Pm)
                                         ' The jump skips the rebuild below. Without it, the
                                         ' same entry would be rebuilt and added a second time.
@@ -345,7 +345,7 @@ Partial Public Class AdomdPivotTable
                                         End If
 
                                         Dim Pm As New Cydalio.OlapParser.ParserObject(CalcMember)
-                                        If Pm.IsValid Then
+                                        If Pm.IsValidObject Then
                                             ParserObjects.Add(Pm)
                                         End If
                                     End If
@@ -397,7 +397,7 @@ Partial Public Class AdomdPivotTable
                                 ' This is inside the RequireDateSubMember branch. A range for
                                 ' which that property is False never reaches ParserObjects.
                                 Dim Pm As New Cydalio.OlapParser.ParserObject(TimeSerie)
-                                If Pm.IsValid Then
+                                If Pm.IsValidObject Then
                                     ParserObjects.Add(Pm)
                                 End If
                             End If
@@ -440,7 +440,7 @@ Partial Public Class AdomdPivotTable
                             End If
 
                             Dim Pm As New Cydalio.OlapParser.ParserObject(TimeSerie)
-                            If Pm.IsValid Then
+                            If Pm.IsValidObject Then
                                 ParserObjects.Add(Pm)
                             End If
                         End If

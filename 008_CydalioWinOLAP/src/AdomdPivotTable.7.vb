@@ -52,7 +52,7 @@ Inherits PivotTable
                     If SelectedException Is Nothing = False Then
                         ' The exception is added to the measure before DisplayExceptions runs, so
                         ' the redisplay includes it.
-                        SelectedMeasure.Exceptions.Add(SelectedException)
+                        SelectedMeasure.PivotExceptions.Add(SelectedException)
                         BeginContentUpdate()
                         DisplayExceptions(SelectedMeasure, SelectedException)
                         EndContentUpdate()
@@ -73,7 +73,7 @@ Inherits PivotTable
                         Exit Sub
                     End If
                     If SelectedException Is Nothing = False Then
-                        SelectedMeasure.Exceptions.Add(SelectedException)
+                        SelectedMeasure.PivotExceptions.Add(SelectedException)
                         BeginContentUpdate()
                         DisplayExceptions(SelectedMeasure, SelectedException)
                         EndContentUpdate()
@@ -140,7 +140,7 @@ Inherits PivotTable
                         Exit Sub
                     End If
                     ' The exception is taken off the measure before its formatting is refreshed.
-                    SelectedMeasure2.Exceptions.Remove(selectedException3)
+                    SelectedMeasure2.PivotExceptions.Remove(selectedException3)
                     BeginContentUpdate()
                     RefreshExceptionFormatting(selectedException3)
                     EndContentUpdate()
@@ -163,10 +163,10 @@ Inherits PivotTable
                     ' Each exception's formatting is refreshed while it is still in the
                     ' collection; clearing first would leave nothing to refresh, and clearing
                     ' inside the loop would break the enumeration.
-                    For Each CurrentException In OldFormattingMeasure.Exceptions
+                    For Each CurrentException In OldFormattingMeasure.PivotExceptions
                         RefreshExceptionFormatting(CurrentException)
                     Next
-                    OldFormattingMeasure.Exceptions.Clear()
+                    OldFormattingMeasure.PivotExceptions.Clear()
                     EndContentUpdate()
                     OnPropertyChanged(Me, PivotTableEvents.ExceptionRemoved, OldFormattingMeasure)
                 End If

@@ -110,7 +110,7 @@ Partial Public Class AdomdPivotTable
                                 ParserObject = New OlapParser.ParserObject(CurrentDimension)
                                 ' Parser objects that report themselves invalid are dropped rather
                                 ' than failing the whole axis.
-                                If ParserObject.IsValid Then
+                                If ParserObject.IsValidObject Then
                                     MyParserObjects.Add(ParserObject)
                                 End If
                             End If
@@ -124,7 +124,7 @@ Partial Public Class AdomdPivotTable
                             End If
                             If Not CurrentHierarchy Is Nothing Then
                                 ParserObjectHierarchy = New OlapParser.ParserObject(CurrentHierarchy)
-                                If ParserObjectHierarchy.IsValid Then
+                                If ParserObjectHierarchy.IsValidObject Then
                                     MyParserObjects.Add(ParserObjectHierarchy)
                                 End If
                             End If
@@ -138,7 +138,7 @@ Partial Public Class AdomdPivotTable
                             End If
                             If Not CurrentLevel Is Nothing Then
                                 ParserObjectLevel = New OlapParser.ParserObject(CurrentLevel)
-                                If ParserObjectLevel.IsValid Then
+                                If ParserObjectLevel.IsValidObject Then
                                     MyParserObjects.Add(ParserObjectLevel)
                                 End If
                             End If
@@ -153,7 +153,7 @@ Partial Public Class AdomdPivotTable
                             End If
                             If Not CurrentMember Is Nothing Then
                                 ParserObjectMember = New OlapParser.ParserObject(CurrentMember)
-                                If ParserObjectMember.IsValid Then
+                                If ParserObjectMember.IsValidObject Then
                                     MyParserObjects.Add(ParserObjectMember)
                                 End If
                             End If
@@ -165,7 +165,7 @@ Partial Public Class AdomdPivotTable
                                 CurrentMeasure = mvarPivottable.Measures(ASMeasure.InnerText)
                                 If Not CurrentMeasure Is Nothing Then
                                     ParserObjectMeasure = New OlapParser.ParserObject(CurrentMeasure)
-                                    If ParserObjectMeasure.IsValid Then
+                                    If ParserObjectMeasure.IsValidObject Then
                                         MyParserObjects.Add(ParserObjectMeasure)
                                     End If
                                 End If
@@ -180,7 +180,7 @@ Partial Public Class AdomdPivotTable
                             CurrentCVMember = GetCVMember(FilterNode)
                             If Not CurrentCVMember Is Nothing Then
                                 ParserObjectCVMember = New OlapParser.ParserObject(CurrentCVMember)
-                                If ParserObjectCVMember.IsValid Then
+                                If ParserObjectCVMember.IsValidObject Then
                                     MyParserObjects.Add(ParserObjectCVMember)
                                 End If
                             End If
@@ -197,7 +197,7 @@ Partial Public Class AdomdPivotTable
                             End If
                             If Not CurrentDimensionMember Is Nothing Then
                                 ParserObjectDimensionMember = New OlapParser.ParserObject(CurrentDimensionMember)
-                                If ParserObjectDimensionMember.IsValid Then
+                                If ParserObjectDimensionMember.IsValidObject Then
                                     MyParserObjects.Add(ParserObjectDimensionMember)
                                 End If
                             End If
@@ -281,7 +281,7 @@ Partial Public Class AdomdPivotTable
                                             End If
 
                                             ParserObjectCalcM = New OlapParser.ParserObject(CurrentCalculatedMeasure)
-                                            If ParserObjectCalcM.IsValid Then
+                                            If ParserObjectCalcM.IsValidObject Then
                                                 MyParserObjects.Add(ParserObjectCalcM)
                                             End If
 

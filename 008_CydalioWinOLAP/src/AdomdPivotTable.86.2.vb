@@ -60,7 +60,7 @@ Partial Public Class AdomdPivotTable
                                 Dim MinRange As New PivotRange(Me.HeaderStartRow, FirstDataRow - 1, MinColumn.Index, MinColumn.Index)
                                 MinRange.HeaderText = CurrentMeasure.NameforCaptions & " (Min)"
                                 Me.ColumnRanges.Add(MinRange)
-                                MinRowCol.Range = MinRange
+                                MinRowCol.PivotRange = MinRange
                             End If
                             ' The marker has to be set before the scans below. They run from
                             ' FirstDataCol to the last column, so without it the new, still empty
@@ -195,7 +195,7 @@ Partial Public Class AdomdPivotTable
                                 Dim MinRange As New PivotRange(Me.HeaderStartRow, FirstDataRow - 1, MinColumn.Index, MinColumn.Index)
                                 MinRange.HeaderText = CurrentMeasure.NameforCaptions & " (Min)"
                                 Me.ColumnRanges.Add(MinRange)
-                                MinRowCol.Range = MinRange
+                                MinRowCol.PivotRange = MinRange
                             End If
                             ' Set before the scans for the same reason as in the right-hand case:
                             ' the inserted column lies inside the scanned span.
@@ -292,7 +292,7 @@ Partial Public Class AdomdPivotTable
                             Dim MinRange As New PivotRange(MinRow.Index, MinRow.Index, Me.HeaderStartCol, FirstDataCol - 1)
                             MinRange.HeaderText = "Min"
                             Me.RowRanges.Add(MinRange)
-                            MinRowCol.Range = MinRange
+                            MinRowCol.PivotRange = MinRange
                         End If
                         Me.Rows(MinRowCol.Index).UserData = MinRowCol
                         Me.CalculatedRowCols.Add(MinRowCol)
@@ -358,7 +358,7 @@ Partial Public Class AdomdPivotTable
                             Dim MinRange As New PivotRange(MinRow.Index, MinRow.Index, Me.HeaderStartCol, FirstDataCol - 1)
                             MinRange.HeaderText = "MIN"
                             Me.RowRanges.Add(MinRange)
-                            MinRowCol.Range = MinRange
+                            MinRowCol.PivotRange = MinRange
                         End If
                         Me.Rows(MinRowCol.Index).UserData = MinRowCol
                         Me.CalculatedRowCols.Add(MinRowCol)
@@ -421,7 +421,7 @@ Partial Public Class AdomdPivotTable
                                 Dim MinRange As New PivotRange(MinRow.Index, MinRow.Index, Me.HeaderStartCol, FirstDataCol - 1)
                                 MinRange.HeaderText = CurrentMeasure.NameforCaptions & " (Min)"
                                 Me.RowRanges.Add(MinRange)
-                                MinRowCol.Range = MinRange
+                                MinRowCol.PivotRange = MinRange
                             End If
                             ' Set before the column scans, which run to the last row, so the
                             ' appended row is not read as data.
@@ -523,7 +523,7 @@ Partial Public Class AdomdPivotTable
                                 Dim MinRange As New PivotRange(MinRow.Index, MinRow.Index, Me.HeaderStartCol, FirstDataCol - 1)
                                 MinRange.HeaderText = CurrentMeasure.NameforCaptions & " (Min)"
                                 Me.RowRanges.Add(MinRange)
-                                MinRowCol.Range = MinRange
+                                MinRowCol.PivotRange = MinRange
                             End If
                             Me.Rows(MinRowCol.Index).UserData = MinRowCol
                             Me.CalculatedRowCols.Add(MinRowCol)
@@ -613,7 +613,7 @@ Partial Public Class AdomdPivotTable
                             Dim MinRange As New PivotRange(Me.HeaderStartRow, FirstDataRow - 1, MinColumn.Index, MinColumn.Index)
                             MinRange.HeaderText = "Min"
                             Me.ColumnRanges.Add(MinRange)
-                            MinRowCol.Range = MinRange
+                            MinRowCol.PivotRange = MinRange
                         End If
                         Me.Cols(MinRowCol.Index).UserData = MinRowCol
                         Me.CalculatedRowCols.Add(MinRowCol)
@@ -673,7 +673,7 @@ Partial Public Class AdomdPivotTable
                             Dim MinRange As New PivotRange(Me.HeaderStartRow, FirstDataRow - 1, MinColumn.Index, MinColumn.Index)
                             MinRange.HeaderText = "Min"
                             Me.ColumnRanges.Add(MinRange)
-                            MinRowCol.Range = MinRange
+                            MinRowCol.PivotRange = MinRange
                         End If
                         Me.Cols(MinRowCol.Index).UserData = MinRowCol
                         Me.CalculatedRowCols.Add(MinRowCol)

@@ -38,7 +38,7 @@ Partial Public Class AdomdPivotTable
                     ' The type check is exact, so a subclass of CalculatedRowCol is not
                     ' matched.
                     If Rows(i).UserData.[GetType]() Is GetType(CalculatedRowCol) Then
-                        If CType(Rows(i).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                        If CType(Rows(i).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                             eRowMatch.Add(i)
                         End If
                     End If
@@ -79,7 +79,7 @@ Partial Public Class AdomdPivotTable
                 For i = iStart To iEnd
                     If Cols(i).UserData Is Nothing Then Continue For
                     If Cols(i).UserData.[GetType]() Is GetType(CalculatedRowCol) Then
-                        If CType(Cols(i).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                        If CType(Cols(i).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                             eColMatch.Add(i)
                         End If
                     End If

@@ -65,7 +65,7 @@ Partial Public Class AdomdPivotTable
 
         firstRow = FirstDataRow
         firstCol = FirstDataColumn
-        MySourceMeasure.DataBar.Databar.Clear()
+        MySourceMeasure.PivotDataBar.Databar.Clear()
 
         ' When measures lie on rows, each matching row gets one bar computed across its columns.
         ' On any other axis, each matching column gets one bar computed down its rows.

@@ -42,7 +42,7 @@ Partial Public Class AdomdPivotTable
                         If Rows(RowIndex).UserData IsNot Nothing AndAlso Rows(RowIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             ' Only totals of this mode match, so RowSum does not remove
                             ' RowPercent rows.
-                            If CType(Rows(RowIndex).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Rows(RowIndex).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 MySumRows.Add(RowIndex)
                             End If
                         End If
@@ -85,7 +85,7 @@ Partial Public Class AdomdPivotTable
                     'Find the columns that are sums
                     For ColIndex = FirstColIndex To Cols.Count - 1
                         If Cols(ColIndex).UserData IsNot Nothing AndAlso Cols(ColIndex).UserData.GetType() Is GetType(CalculatedRowCol) Then
-                            If CType(Cols(ColIndex).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Cols(ColIndex).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 MySumCols.Add(ColIndex)
                             End If
                         End If

@@ -106,7 +106,7 @@ Partial Public Class AdomdPivotTable
         ' Every matching cell is copied in turn, so the last match in row-major order wins.
         For i As Integer = MyStartRow To MyRows - 1
             For k = MyStartCol To MyCols - 1
-                obj = MySmartTable.Rows(i).Item(k)
+                obj = MySmartTable.SmartRows(i).Item(k)
                 If obj Is Nothing Then
                     Continue For
                 ElseIf obj.GetType IsNot GetType(StaticCell) Then
@@ -144,7 +144,7 @@ Partial Public Class AdomdPivotTable
 
         For i As Integer = MyStartRow To MyRows - 1
             For k = MyStartCol To MyCols - 1
-                obj = MySmartTable.Rows(i).Item(k)
+                obj = MySmartTable.SmartRows(i).Item(k)
                 If obj Is Nothing Then
                     Continue For
                 ElseIf obj.GetType IsNot GetType(StaticCell) Then
@@ -185,13 +185,13 @@ Partial Public Class AdomdPivotTable
         'Get to the top
         If MyStartRow > 0 Then
             For i = 0 To MyStartRow - 1
-                If MySmartTable.Rows(i).Item(MyColumn) Is Nothing Then
+                If MySmartTable.SmartRows(i).Item(MyColumn) Is Nothing Then
                     Continue For
-                ElseIf MySmartTable.Rows(i).Item(MyColumn).GetType IsNot GetType(StaticMember) Then
+                ElseIf MySmartTable.SmartRows(i).Item(MyColumn).GetType IsNot GetType(StaticMember) Then
                     Continue For
                 End If
 
-                MyStaticMember = MySmartTable.Rows(i).Item(MyColumn)
+                MyStaticMember = MySmartTable.SmartRows(i).Item(MyColumn)
 
                 MyStaticMembers.Add(MyStaticMember)
             Next
@@ -200,13 +200,13 @@ Partial Public Class AdomdPivotTable
         'Get To one side
         If MyStartColumn > 0 Then
             For k = 0 To MyStartColumn - 1
-                If MySmartTable.Rows(MyRow).Item(k) Is Nothing Then
+                If MySmartTable.SmartRows(MyRow).Item(k) Is Nothing Then
                     Continue For
-                ElseIf MySmartTable.Rows(MyRow).Item(k).GetType IsNot GetType(StaticMember) Then
+                ElseIf MySmartTable.SmartRows(MyRow).Item(k).GetType IsNot GetType(StaticMember) Then
                     Continue For
                 End If
 
-                MyStaticMember = MySmartTable.Rows(MyRow).Item(k)
+                MyStaticMember = MySmartTable.SmartRows(MyRow).Item(k)
 
                 MyStaticMembers.Add(MyStaticMember)
             Next

@@ -164,14 +164,14 @@ Partial Public Class AdomdPivotTable
                     ReturnTable = New SmartTable
 
                     For ColIndex = 1 To DimensionsCount
-                        ReturnTable.Columns.Add(New SmartColumn)
+                        ReturnTable.SmartColumns.Add(New SmartColumn)
                     Next
 
                     For RowIndex = 1 To MeasuresCount
                         ' A new array is created for each row so that rows do not share
                         ' storage.
                         Dim items(DimensionsCount - 1) As Object
-                        ReturnTable.Rows.Add(items)
+                        ReturnTable.SmartRows.Add(items)
                     Next
 
                     'return the table from grid
@@ -183,7 +183,7 @@ Partial Public Class AdomdPivotTable
                         For ColIndex = GetDimensionCount To Me.Grid.Cols.Count - 1
                             ' Each grid value goes through GetStaticMemberFromObject instead
                             ' of being stored as the raw grid object.
-                            ReturnTable.Rows(r)(c) = (GetStaticMemberFromObject(Me.Grid(RowIndex, ColIndex), "CSM"))
+                            ReturnTable.SmartRows(r)(c) = (GetStaticMemberFromObject(Me.Grid(RowIndex, ColIndex), "CSM"))
                             c = c + 1
                         Next
                         r = r + 1

@@ -73,7 +73,7 @@ Partial Public Class AdomdPivotTable
                             oTempRange = New PivotRange(Me.HeaderStartRow, iDataRow - 1, myColumn.Index, myColumn.Index)
                             oTempRange.Caption = myM.Caption & " (Avg)"
                             Me.ColumnRanges.Add(oTempRange)
-                            myTempCR.Range = oTempRange
+                            myTempCR.PivotRange = oTempRange
                         End If
 
                         ' UserData must be set before the averaging loop below. That loop
@@ -130,8 +130,8 @@ Partial Public Class AdomdPivotTable
                                     ' current culture's separators.
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.FormatString))
                                     Else
                                         ' Same fallback as the formatted branches: two
                                         ' decimals, leading zero, grouped digits, no
@@ -141,8 +141,8 @@ Partial Public Class AdomdPivotTable
                                 Else
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(lRow, myColumn.Index, Format(0, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(lRow, myColumn.Index, Format(0, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(lRow, myColumn.Index, Format(0, myM.FormatString))
                                     Else
                                         Me.SetData(lRow, myColumn.Index, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                     End If
@@ -209,7 +209,7 @@ Partial Public Class AdomdPivotTable
                             oTempRange = New PivotRange(Me.HeaderStartRow, iDataRow - 1, myColumn.Index, myColumn.Index)
                             oTempRange.Caption = myM.Caption & " (Avg)"
                             Me.ColumnRanges.Add(oTempRange)
-                            myTempCR.Range = oTempRange
+                            myTempCR.PivotRange = oTempRange
                         End If
 
                         Me.Cols(myTempCR.Index).UserData = myTempCR
@@ -241,16 +241,16 @@ Partial Public Class AdomdPivotTable
                                 If iCount <> 0 AndAlso dSum <> 0 Then
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(lRow, myColumn.Index, Format(dSum / iCount, myM.FormatString))
                                     Else
                                         Me.SetData(lRow, myColumn.Index, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                     End If
                                 Else
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(lRow, myColumn.Index, Format(0, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(lRow, myColumn.Index, Format(0, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(lRow, myColumn.Index, Format(0, myM.FormatString))
                                     Else
                                         Me.SetData(lRow, myColumn.Index, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                     End If
@@ -301,7 +301,7 @@ Partial Public Class AdomdPivotTable
                         oTempRange = New PivotRange(myRow.Index, myRow.Index, Me.HeaderStartColumn, iDataCol - 1)
                         oTempRange.Caption = "Avg"
                         Me.RowRanges.Add(oTempRange)
-                        myTempCR.Range = oTempRange
+                        myTempCR.PivotRange = oTempRange
                     End If
 
                     Me.Rows(myTempCR.Index).UserData = myTempCR
@@ -312,7 +312,7 @@ Partial Public Class AdomdPivotTable
                         ' AverageTop rows, including the one just inserted.
                         If Me.Rows(iRow).UserData IsNot Nothing AndAlso Me.Rows(iRow).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             oCR = CType(Me.Rows(iRow).UserData, CalculatedRowCol)
-                            If oCR.ShowMode = PivotShowMode.AverageTop Then
+                            If oCR.PivotShowMode = PivotShowMode.AverageTop Then
                                 For iCurrentCol = iDataCol To Me.Cols.Count - 1
                                     If Me.Cols(iCurrentCol).UserData Is Nothing Then
                                         ' The measure comes from the column, read through the
@@ -341,16 +341,16 @@ Partial Public Class AdomdPivotTable
                                                     ' row found by the outer loop only decides whether
                                                     ' this column is visited.
                                                     Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(myRow.Index, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
                                             Else
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(myRow.Index, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
@@ -392,7 +392,7 @@ Partial Public Class AdomdPivotTable
                         oTempRange = New PivotRange(myRow.Index, myRow.Index, Me.HeaderStartColumn, iDataCol - 1)
                         oTempRange.Caption = "Avg"
                         Me.RowRanges.Add(oTempRange)
-                        myTempCR.Range = oTempRange
+                        myTempCR.PivotRange = oTempRange
                     End If
 
                     Me.Rows(myTempCR.Index).UserData = myTempCR
@@ -401,7 +401,7 @@ Partial Public Class AdomdPivotTable
                     For iRow = iDataRow To Me.Rows.Count - 1
                         If Me.Rows(iRow).UserData IsNot Nothing AndAlso Me.Rows(iRow).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             oCR = CType(Me.Rows(iRow).UserData, CalculatedRowCol)
-                            If oCR.ShowMode = PivotShowMode.AverageBottom Then
+                            If oCR.PivotShowMode = PivotShowMode.AverageBottom Then
                                 For iCurrentCol = iDataCol To Me.Cols.Count - 1
                                     If Me.Cols(iCurrentCol).UserData Is Nothing Then
                                         oMeasure = Me.MeasureAt(iRow, iCurrentCol)
@@ -425,16 +425,16 @@ Partial Public Class AdomdPivotTable
                                             If iCount <> 0 AndAlso dSum <> 0 Then
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(myRow.Index, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
                                             Else
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(myRow.Index, iCurrentCol, Format(0, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(myRow.Index, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
@@ -487,7 +487,7 @@ Partial Public Class AdomdPivotTable
                             oTempRange = New PivotRange(myRow.Index, myRow.Index, Me.HeaderStartColumn, iDataCol - 1)
                             oTempRange.Caption = myM.Caption & " (Avg)"
                             Me.RowRanges.Add(oTempRange)
-                            myTempCR.Range = oTempRange
+                            myTempCR.PivotRange = oTempRange
                         End If
 
                         Me.Rows(myTempCR.Index).UserData = myTempCR
@@ -522,16 +522,16 @@ Partial Public Class AdomdPivotTable
                                 If iCount <> 0 AndAlso dSum <> 0 Then
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.FormatString))
                                     Else
                                         Me.SetData(myRow.Index, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                     End If
                                 Else
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.FormatString))
                                     Else
                                         Me.SetData(myRow.Index, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                     End If
@@ -591,7 +591,7 @@ Partial Public Class AdomdPivotTable
                             oTempRange = New PivotRange(myRow.Index, myRow.Index, Me.HeaderStartColumn, iDataCol - 1)
                             oTempRange.Caption = myM.Caption & " (Avg)"
                             Me.RowRanges.Add(oTempRange)
-                            myTempCR.Range = oTempRange
+                            myTempCR.PivotRange = oTempRange
                         End If
 
                         Me.Rows(myTempCR.Index).UserData = myTempCR
@@ -620,16 +620,16 @@ Partial Public Class AdomdPivotTable
                                 If iCount <> 0 AndAlso dSum <> 0 Then
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(myRow.Index, iCurrentCol, Format(dSum / iCount, myM.FormatString))
                                     Else
                                         Me.SetData(myRow.Index, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                     End If
                                 Else
                                     If Not String.IsNullOrEmpty(myM.FormatString) Then
                                         Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.FormatString))
-                                    ElseIf Not String.IsNullOrEmpty(myM.DefaultFormat) Then
-                                        Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.DefaultFormat))
+                                    ElseIf Not String.IsNullOrEmpty(myM.FormatString) Then
+                                        Me.SetData(myRow.Index, iCurrentCol, Format(0, myM.FormatString))
                                     Else
                                         Me.SetData(myRow.Index, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                     End If
@@ -677,7 +677,7 @@ Partial Public Class AdomdPivotTable
                         oTempRange = New PivotRange(Me.HeaderStartRow, iDataRow - 1, myColumn.Index, myColumn.Index)
                         oTempRange.Caption = "Avg"
                         Me.ColumnRanges.Add(oTempRange)
-                        myTempCR.Range = oTempRange
+                        myTempCR.PivotRange = oTempRange
                     End If
 
                     Me.Cols(myTempCR.Index).UserData = myTempCR
@@ -689,7 +689,7 @@ Partial Public Class AdomdPivotTable
                     For iCurrentCol = myColumn.Index To Me.Cols.Count - 1
                         If Me.Cols(iCurrentCol).UserData IsNot Nothing AndAlso Me.Cols(iCurrentCol).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             oCR = CType(Me.Cols(iCurrentCol).UserData, CalculatedRowCol)
-                            If oCR.ShowMode = PivotShowMode.AverageLeft Then
+                            If oCR.PivotShowMode = PivotShowMode.AverageLeft Then
                                 For iRow = iDataRow To Me.Rows.Count - 1
                                     If Me.Rows(iRow).UserData Is Nothing Then
                                         ' The measure comes from the row, so each cell of the
@@ -713,16 +713,16 @@ Partial Public Class AdomdPivotTable
                                             If iCount <> 0 AndAlso dSum <> 0 Then
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(iRow, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
                                             Else
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(iRow, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
@@ -763,7 +763,7 @@ Partial Public Class AdomdPivotTable
                         oTempRange = New PivotRange(Me.HeaderStartRow, iDataRow - 1, myColumn.Index, myColumn.Index)
                         oTempRange.Caption = "Avg"
                         Me.ColumnRanges.Add(oTempRange)
-                        myTempCR.Range = oTempRange
+                        myTempCR.PivotRange = oTempRange
                     End If
 
                     Me.Cols(myTempCR.Index).UserData = myTempCR
@@ -772,7 +772,7 @@ Partial Public Class AdomdPivotTable
                     For iCurrentCol = iDataCol To Me.Cols.Count - 1
                         If Me.Cols(iCurrentCol).UserData IsNot Nothing AndAlso Me.Cols(iCurrentCol).UserData.GetType() Is GetType(CalculatedRowCol) Then
                             oCR = CType(Me.Cols(iCurrentCol).UserData, CalculatedRowCol)
-                            If oCR.ShowMode = PivotShowMode.AverageRight Then
+                            If oCR.PivotShowMode = PivotShowMode.AverageRight Then
                                 For iRow = iDataRow To Me.Rows.Count - 1
                                     If Me.Rows(iRow).UserData Is Nothing Then
                                         oMeasure = Me.MeasureAt(iRow, iCurrentCol)
@@ -794,16 +794,16 @@ Partial Public Class AdomdPivotTable
                                             If iCount <> 0 AndAlso dSum <> 0 Then
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(iRow, iCurrentCol, Format(dSum / iCount, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(iRow, iCurrentCol, FormatNumber(dSum / iCount, 2, TriState.True, TriState.False, TriState.True))
                                                 End If
                                             Else
                                                 If Not String.IsNullOrEmpty(oMeasure.FormatString) Then
                                                     Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.FormatString))
-                                                ElseIf Not String.IsNullOrEmpty(oMeasure.DefaultFormat) Then
-                                                    Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.DefaultFormat))
+                                                ElseIf Not String.IsNullOrEmpty(oMeasure.FormatString) Then
+                                                    Me.SetData(iRow, iCurrentCol, Format(0, oMeasure.FormatString))
                                                 Else
                                                     Me.SetData(iRow, iCurrentCol, FormatNumber(0, 2, TriState.True, TriState.False, TriState.True))
                                                 End If

@@ -135,9 +135,9 @@ Partial Public Class AdomdPivotTable
                                             ' flagged. Otherwise the first formatted value that
                                             ' ends in "%" after trimming sets the flag, for
                                             ' example "12.5 %".
-                                            If Measure.IsPercentage OrElse String.IsNullOrEmpty(Cell.FormattedValue) Then
+                                            If Measure.IsPercent OrElse String.IsNullOrEmpty(Cell.FormattedValue) Then
                                             Else
-                                                If Cell.FormattedValue.Trim().EndsWith("%") Then Measure.IsPercentage = True
+                                                If Cell.FormattedValue.Trim().EndsWith("%") Then Measure.IsPercent = True
                                             End If
                                             ' A non-empty FormatString on the measure overrides
                                             ' the server's formatted text. It is applied to CDbl
@@ -242,9 +242,9 @@ Partial Public Class AdomdPivotTable
                                         If Measure IsNot Nothing Then
                                             If Cell.Value IsNot Nothing Then
                                                 CellPropertyRoutines.PrepareMeasureDataType(Cell, Measure)
-                                                If Measure.IsPercentage OrElse String.IsNullOrEmpty(Cell.FormattedValue) Then
+                                                If Measure.IsPercent OrElse String.IsNullOrEmpty(Cell.FormattedValue) Then
                                                 Else
-                                                    If Cell.FormattedValue.Trim().EndsWith("%") Then Measure.IsPercentage = True
+                                                    If Cell.FormattedValue.Trim().EndsWith("%") Then Measure.IsPercent = True
                                                 End If
                                                 If Not String.IsNullOrEmpty(Measure.FormatString) Then SetExtendedGridCellValue(CurrentColIndex, CurrentRowIndex, Format(CDbl(Cell.Value), Measure.FormatString))
                                             End If

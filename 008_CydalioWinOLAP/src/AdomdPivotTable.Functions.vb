@@ -46,7 +46,7 @@ Partial Public Class AdomdPivotTable
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         ' A rule whose Type is neither Percent nor Number matches nothing.
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue > objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue < objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
                                 ' GetIconIndex depends on the icon set's IconStyle, so the same
                                 ' rule can pick a different image when the style changes. The
                                 ' result is used as a position in IconImageList.Images and must
@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue > objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue <= objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue < objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -88,7 +88,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue <= objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
 
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.PercentValue < objIconSetRule.Value2 * MaxValue * 0.01 Then
+                            If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * MaxValue * 0.01 Then
                                 SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -178,7 +178,7 @@ Partial Public Class AdomdPivotTable
 
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue > objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue < objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
                                 ' The icon set index is passed first and the cell index second.
                                 ' This is the reverse of the order used when no axis is given.
                                 SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
@@ -192,7 +192,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue > objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue <= objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -204,7 +204,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue < objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
@@ -216,7 +216,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
-                            If MyCell.PercentValue >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.PercentValue <= objIconSetRule.Value2 * 0.01 Then
+                            If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
                                 SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If

@@ -91,8 +91,8 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
             ' With one measure, it applies to every cell. Its named style replaces DataStyle when
             ' that style exists.
             msr = Me.PivotLayout.Measures(0)
-            If Not Me.Styles(msr.StyleName) Is Nothing Then
-              style = Me.Styles(msr.StyleName)
+            If Not Me.Styles(msr.Style) Is Nothing Then
+              style = Me.Styles(msr.Style)
             End If
             For i = 0 To Me.PivotLayout.RowCount - 1
               curColIndex = curFixedCellColIndex
@@ -137,7 +137,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                         End If
                       End If
                       If Not msr Is Nothing AndAlso Not msr.KPI Is Nothing AndAlso Not curCell.Value Is Nothing Then
-                        If Not Me.Styles(msr.StyleName) Is Nothing Then
+                        If Not Me.Styles(msr.Style) Is Nothing Then
                           ' The 32-pixel icon list is used when it exists. Otherwise the 16-pixel
                           ' list is used.
                           If Not Me.KpiImages32 Is Nothing Then
@@ -157,8 +157,8 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                               ' style.
                               SetData(curRowIndex, curColIndex, "")
                               SetCellImage(curRowIndex, curColIndex, Me.KpiImages32.Images(kpiIndex32))
-                              Me.Styles(msr.StyleName).ImageAlign = ImageAlignEnum.CenterCenter
-                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(msr.StyleName))
+                              Me.Styles(msr.Style).ImageAlign = ImageAlignEnum.CenterCenter
+                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(msr.Style))
                             End If
                           Else
                             kpiIndex16 = -1
@@ -172,8 +172,8 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                             If kpiIndex16 <> -1 Then
                               SetData(curRowIndex, curColIndex, "")
                               SetCellImage(curRowIndex, curColIndex, Me.KpiImages16.Images(kpiIndex16))
-                              Me.Styles(msr.StyleName).ImageAlign = ImageAlignEnum.CenterCenter
-                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(msr.StyleName))
+                              Me.Styles(msr.Style).ImageAlign = ImageAlignEnum.CenterCenter
+                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(msr.Style))
                             End If
                           End If
                         End If
@@ -239,20 +239,20 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                             SetData(curRowIndex, curColIndex, Format(CDec(curCell.Value), cellPivotMeasure.FormatString))
                           End If
                         End If
-                        If Not Me.Styles(cellPivotMeasure.StyleName) Is Nothing Then
+                        If Not Me.Styles(cellPivotMeasure.Style) Is Nothing Then
                           curCellStyle = GetCellStyle(curRowIndex, curColIndex)
                           If Not curCellStyle Is Nothing Then
                             ' The measure style replaces only the default DataStyle. Any other
                             ' style already on the cell is kept.
                             If curCellStyle.Name.Equals(style.Name) Then
-                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.StyleName))
+                              SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.Style))
                             End If
                           Else
-                            SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.StyleName))
+                            SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.Style))
                           End If
                         End If
                         If Not cellPivotMeasure.KPI Is Nothing AndAlso Not curCell.Value Is Nothing Then
-                          If Not Me.Styles(cellPivotMeasure.StyleName) Is Nothing Then
+                          If Not Me.Styles(cellPivotMeasure.Style) Is Nothing Then
                             If Not Me.KpiImages32 Is Nothing Then
                               kpiIndex32 = -1
                               If cellPivotMeasure.IsKpiStatus Then
@@ -265,8 +265,8 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                               If kpiIndex32 <> -1 Then
                                 SetData(curRowIndex, curColIndex, "")
                                 SetCellImage(curRowIndex, curColIndex, Me.KpiImages32.Images(kpiIndex32))
-                                Me.Styles(cellPivotMeasure.StyleName).ImageAlign = ImageAlignEnum.CenterCenter
-                                SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.StyleName))
+                                Me.Styles(cellPivotMeasure.Style).ImageAlign = ImageAlignEnum.CenterCenter
+                                SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.Style))
                               End If
                             Else
                               kpiIndex16 = -1
@@ -280,8 +280,8 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                               If kpiIndex16 <> -1 Then
                                 SetData(curRowIndex, curColIndex, "")
                                 SetCellImage(curRowIndex, curColIndex, Me.KpiImages16.Images(kpiIndex16))
-                                Me.Styles(cellPivotMeasure.StyleName).ImageAlign = ImageAlignEnum.CenterCenter
-                                SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.StyleName))
+                                Me.Styles(cellPivotMeasure.Style).ImageAlign = ImageAlignEnum.CenterCenter
+                                SetCellStyle(curRowIndex, curColIndex, Me.Styles(cellPivotMeasure.Style))
                               End If
                             End If
                           End If

@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
                         ' The exact type is compared, so UserData of a type derived from
                         ' CalculatedRowCol does not match.
                         If Rows(MyRowCounter).UserData IsNot Nothing AndAlso Rows(MyRowCounter).UserData.GetType() Is GetType(CalculatedRowCol) Then
-                            If CType(Rows(MyRowCounter).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Rows(MyRowCounter).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 RowsToRemove.Add(MyRowCounter)
                             End If
                         End If
@@ -81,7 +81,7 @@ Partial Public Class AdomdPivotTable
                     ColumnsToRemove = New List(Of Integer)
                     For MyColumnCounter = MyFixedColumns To Cols.Count - 1
                         If Cols(MyColumnCounter).UserData IsNot Nothing AndAlso Cols(MyColumnCounter).UserData.GetType() Is GetType(CalculatedRowCol) Then
-                            If CType(Cols(MyColumnCounter).UserData, CalculatedRowCol).ShowMode = MyMode Then
+                            If CType(Cols(MyColumnCounter).UserData, CalculatedRowCol).PivotShowMode = MyMode Then
                                 ColumnsToRemove.Add(MyColumnCounter)
                             End If
                         End If

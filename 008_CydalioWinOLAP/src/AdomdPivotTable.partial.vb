@@ -83,7 +83,7 @@ Partial Public Class AdomdPivotTable
                 ' either lookup returns Nothing, no note item is added, but "Change cell value"
                 ' still is.
                 If HasCellNote(currentRow, currentColumn) Then
-                    myCellNote = CType(Me.SmartTable.CellNotes.Item(currentRow, currentColumn), PivotCellNote)
+                    myCellNote = CType(Me.SmartTable.PivotCellNotes.Item(currentRow, currentColumn), PivotCellNote)
                     If myCellNote Is Nothing = False Then
                         SetCellNoteMembers(currentRow, currentColumn, myCellNote)
 

@@ -160,7 +160,7 @@ Partial Public Class AdomdRankTrendTable
 
                             ' Each parsed object is added only if ParserObject accepts it.
                             ' Rejected objects are skipped, not reported.
-                            bIsValid = (MyParserObject.IsValid = True)
+                            bIsValid = (MyParserObject.IsValidObject = True)
                             If (bIsValid) Then
                                 MyColumnOpParserObjects.Add(MyParserObject)
                             End If
@@ -189,7 +189,7 @@ Partial Public Class AdomdRankTrendTable
                             If (bIsValid) Then
                                 Dim MyParserObject As New ParserObject(mylevel)
 
-                                bIsValid = (MyParserObject.IsValid = True)
+                                bIsValid = (MyParserObject.IsValidObject = True)
                                 If (bIsValid) Then
                                     MyColumnOpParserObjects.Add(MyParserObject)
                                 End If
@@ -211,7 +211,7 @@ Partial Public Class AdomdRankTrendTable
 
                                     Dim MyParserObject As New ParserObject(MyCVMember)
 
-                                    bIsValid = (MyParserObject.IsValid = True)
+                                    bIsValid = (MyParserObject.IsValidObject = True)
                                     If (bIsValid) Then
                                         MyColumnOpParserObjects.Add(MyParserObject)
                                     End If
@@ -255,7 +255,7 @@ Partial Public Class AdomdRankTrendTable
                                             Dim MyCVMdxMember As Connectors.Olap.CVMdxMember = New Connectors.Olap.CVMdxMember(MyHierarchy, strMdxMemberName)
                                             Dim MyParserObject As New ParserObject(MyCVMdxMember)
 
-                                            bIsValid = (MyParserObject.IsValid = True)
+                                            bIsValid = (MyParserObject.IsValidObject = True)
                                             If (bIsValid) Then
                                                 MyColumnOpParserObjects.Add(MyParserObject)
                                             End If
@@ -366,7 +366,7 @@ Partial Public Class AdomdRankTrendTable
 
                                                 Dim MyParserObject As New ParserObject(MyCVRangeMember)
 
-                                                bIsValid = (MyParserObject.IsValid = True)
+                                                bIsValid = (MyParserObject.IsValidObject = True)
                                                 If (bIsValid) Then
                                                     MyColumnOpParserObjects.Add(MyParserObject)
                                                 End If
@@ -477,7 +477,7 @@ Partial Public Class AdomdRankTrendTable
 
                                 Dim MyMeasureParserObject As New ParserObject(MyMeasure)
 
-                                bIsValid = (MyMeasureParserObject.IsValid = True)
+                                bIsValid = (MyMeasureParserObject.IsValidObject = True)
                                 If (bIsValid) Then
                                     MyMeasuresOpParserObjects.Add(MyMeasureParserObject)
                                 End If
@@ -540,7 +540,7 @@ Partial Public Class AdomdRankTrendTable
                                     ' Start and end are checked separately. If only one
                                     ' passes, only that one is added, so Rows and Filters can
                                     ' differ in count.
-                                    bIsValid = (MyRowParserObject.IsValid = True)
+                                    bIsValid = (MyRowParserObject.IsValidObject = True)
                                     If (bIsValid) Then
                                         MyRowsOpParserObjects.Add(MyRowParserObject)
                                     End If
@@ -549,7 +549,7 @@ Partial Public Class AdomdRankTrendTable
                                     '/-----------------------------------------------------
                                     Dim MyFilerParserObject As New ParserObject(MyEndMember)
 
-                                    bIsValid = (MyFilerParserObject.IsValid = True)
+                                    bIsValid = (MyFilerParserObject.IsValidObject = True)
                                     If (bIsValid) Then
                                         MyFiltersOpParserObjects.Add(MyFilerParserObject)
                                     End If
@@ -678,7 +678,7 @@ Partial Public Class AdomdRankTrendTable
 
                             Dim MyParserObject As New ParserObject(MyFilterMember)
 
-                            bIsValid = (MyParserObject.IsValid = True)
+                            bIsValid = (MyParserObject.IsValidObject = True)
                             If (bIsValid) Then
                                 FilterMembersParserObjects.Add(MyParserObject)
                             End If

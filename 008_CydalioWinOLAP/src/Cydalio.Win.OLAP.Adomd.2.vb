@@ -65,22 +65,22 @@ Partial Public Class AdomdPivotTable
 
 		' Row and column members get separate lists, each after its own rule. Either list is
 		' skipped when it is empty.
-		If (MyMember.Members.Count > 0 AndAlso MyMember.Members.RowMembers.Count > 0) Then
+		If (MyMember.StaticMembers.Count > 0 AndAlso MyMember.StaticMembers.RowMembers.Count > 0) Then
 			tmpString &= "<parm><hr noshade size=1 style='margin:1' color=#808080></parm>"
 			tmpString = tmpString & "<li>" & ""
 			tmpString &= "<ul>"
-			For Each tmpMember In MyMember.Members.RowMembers
+			For Each tmpMember In MyMember.StaticMembers.RowMembers
 				tmpString = tmpString & "<li><b>" & Replace(Replace(tmpMember.CP, "<", "&lt;"), ">", "&gt;") & "</b></li>"
 			Next
 			tmpString &= "</ul>"
 			tmpString &= "</li>"
 		End If
 
-		If (MyMember.Members.Count > 0 AndAlso MyMember.Members.ColumnMembers.Count > 0) Then
+		If (MyMember.StaticMembers.Count > 0 AndAlso MyMember.StaticMembers.ColumnMembers.Count > 0) Then
 			tmpString &= "<parm><hr noshade size=1 style='margin:1' color=#808080></parm>"
 			tmpString = tmpString & "<li>" & ""
 			tmpString &= "<ul>"
-			For Each tmpMember In MyMember.Members.ColumnMembers
+			For Each tmpMember In MyMember.StaticMembers.ColumnMembers
 				tmpString = tmpString & "<li><b>" & Replace(Replace(tmpMember.CP, "<", "&lt;"), ">", "&gt;") & "</b></li>"
 			Next
 			tmpString &= "</ul>"
@@ -98,7 +98,7 @@ Partial Public Class AdomdPivotTable
 			Return Nothing
 		End If
 
-		If (MyMember.Members Is Nothing) Then Return Nothing
+		If (MyMember.StaticMembers Is Nothing) Then Return Nothing
 
 		If (Me.Layout Is Nothing) Then
 			Return Nothing
@@ -119,7 +119,7 @@ Partial Public Class AdomdPivotTable
 
 		' When there are several measures, the first of the cell's members whose unique name
 		' finds a measure wins. Members that find nothing are skipped.
-		For Each tmpMember In MyMember.Members
+		For Each tmpMember In MyMember.StaticMembers
 			If (Me.Layout.PivotMeasures(tmpMember.UN) IsNot Nothing) Then
 				Return Me.Layout.PivotMeasures(tmpMember.UN)
 			End If
@@ -136,7 +136,7 @@ Partial Public Class AdomdPivotTable
 			Return String.Empty
 		End If
 
-		If (MyMember.Members Is Nothing) Then
+		If (MyMember.StaticMembers Is Nothing) Then
 			Return String.Empty
 		End If
 
@@ -156,7 +156,7 @@ Partial Public Class AdomdPivotTable
 			Return Me.Layout.PivotMeasures(0).Caption
 		End If
 
-		For Each tmpMember In MyMember.Members
+		For Each tmpMember In MyMember.StaticMembers
 			If (Me.Layout.PivotMeasures(tmpMember.UN) IsNot Nothing) Then
 				Return Me.Layout.PivotMeasures(tmpMember.UN).Caption
 			End If

@@ -177,9 +177,9 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
 
                                 ' The parent name is set only when the parent's member is exactly
                                 ' SAMember.
-                                If SegmentationNode.Parent IsNot Nothing AndAlso SegmentationNode.Parent.Member IsNot Nothing AndAlso SegmentationNode.Parent.Member.GetType Is GetType(SAMember) Then
+                                If SegmentationNode.ParentNode IsNot Nothing AndAlso SegmentationNode.ParentNode.Member IsNot Nothing AndAlso SegmentationNode.ParentNode.Member.GetType Is GetType(SAMember) Then
 
-                                    Dim myParentMember As SAMember = CType(SegmentationNode.Parent.Member, SAMember)
+                                    Dim myParentMember As SAMember = CType(SegmentationNode.ParentNode.Member, SAMember)
 
                                     mySnapShotNode.ParentFullName = myParentMember.FullName
 

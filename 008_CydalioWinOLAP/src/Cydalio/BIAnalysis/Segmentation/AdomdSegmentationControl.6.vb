@@ -82,9 +82,9 @@ Partial Public Class AdomdSegmentationControl
             Case SANodeTypeEnum.SubMember
                 If mvarSelectedNode.SAFilter.Members Is Nothing Then Exit Sub
                 If mvarSelectedNode.SAFilter.Members.Count <= 0 Then Exit Sub
-                If mvarSelectedNode.Parent Is Nothing Then Exit Sub
-                If mvarSelectedNode.Parent.Tag Is Nothing Then Exit Sub
-                If mvarSelectedNode.Parent.Tag.GetType IsNot GetType(SAMember) Then Exit Sub
+                If mvarSelectedNode.ParentNode Is Nothing Then Exit Sub
+                If mvarSelectedNode.ParentNode.Tag Is Nothing Then Exit Sub
+                If mvarSelectedNode.ParentNode.Tag.GetType IsNot GetType(SAMember) Then Exit Sub
 
                 mvarTempMember = CType(CType(mvarSelectedNode.Tag, SAMember).Clone, SAMember)
                 mvarTempMembers = New SAMembers

@@ -21,11 +21,11 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
         ''' </summary>
         Public Overrides Sub MaxNodesChanged()
             If mvarCellSet Is Nothing OrElse mvarCellSet.Axes Is Nothing OrElse mvarCellSet.Axes(0) Is Nothing OrElse mvarCellSet.Axes(0).Positions Is Nothing OrElse mvarCellSet.Axes(0).Positions.Count <= 0 Then Return
-            If mvarSelectedNode Is Nothing OrElse mvarSelectedNode.Level Is Nothing Then Exit Sub
+            If mvarSelectedNode Is Nothing OrElse mvarSelectedNode.SegmentationLevel Is Nothing Then Exit Sub
             Cursor = Cursors.WaitCursor
             Dim myMySAMember As SAMember = Nothing
             Try
-                Dim myLevel As SegmentationLevel = CType(mvarSelectedNode.Level, SegmentationLevel)
+                Dim myLevel As SegmentationLevel = CType(mvarSelectedNode.SegmentationLevel, SegmentationLevel)
                 ' Exit Try skips the rebuild and leaves the existing nodes untouched.
                 If myLevel Is Nothing OrElse myLevel.SegmentationNodes Is Nothing OrElse myLevel.SegmentationNodes.Count <= 0 Then Exit Try
                 ' Cleared before rebuilding so that repeated calls don't add the same nodes twice.

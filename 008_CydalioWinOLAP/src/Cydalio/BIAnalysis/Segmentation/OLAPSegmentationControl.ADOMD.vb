@@ -106,7 +106,7 @@ Partial Public Class AdomdSegmentationControl
 
                             Dim myPObject As ParserObject = New ParserObject(myMemberObject)
 
-                            If myPObject.IsValid Then
+                            If myPObject.IsValidObject Then
                                 myParserObjects_1_Axis.Add(myPObject)
                             End If
 
@@ -181,7 +181,7 @@ Partial Public Class AdomdSegmentationControl
 
                                 Dim myPObject As ParserObject = New ParserObject(myMeasureObject)
 
-                                If myPObject.IsValid Then
+                                If myPObject.IsValidObject Then
                                     myParserObjects_2_Axis.Add(myPObject)
                                 End If
 
@@ -255,7 +255,7 @@ Partial Public Class AdomdSegmentationControl
 
                             Dim myPObject As ParserObject = New ParserObject(myMemberObject)
 
-                            If myPObject.IsValid Then
+                            If myPObject.IsValidObject Then
                                 myParserObjects_m1_Axis.Add(myPObject)
                             End If
 

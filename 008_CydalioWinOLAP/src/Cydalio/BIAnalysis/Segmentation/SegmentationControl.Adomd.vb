@@ -80,7 +80,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
           Dim ParentHierarchy As ParserHierarchy = Nothing
           Dim ParentCaption As String = Nothing
           For Each ParentMember In CType(SegmentationOptions.SegmentationColumnMemberNames, List(Of ParserObject))
-            ParentHierarchy = CType(ParentMember.Hierarchy, ParserHierarchy)
+            ParentHierarchy = CType(ParentMember.ParserHierarchy, ParserHierarchy)
             If ParentHierarchy IsNot Nothing Then
               ParentCaption = CStr(ParentHierarchy.GetCaption(""))
               If Not String.IsNullOrEmpty(ParentCaption) Then
@@ -135,7 +135,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
           Dim ParentHierarchy As ParserHierarchy = Nothing
           Dim ParentCaption As String = Nothing
           For Each ParentMember In CType(SegmentationOptions.SegmentationRowMemberNames, List(Of ParserObject))
-            ParentHierarchy = CType(ParentMember.Hierarchy, ParserHierarchy)
+            ParentHierarchy = CType(ParentMember.ParserHierarchy, ParserHierarchy)
             If ParentHierarchy IsNot Nothing Then
               ParentCaption = CStr(ParentHierarchy.GetCaption(""))
               If Not String.IsNullOrEmpty(ParentCaption) Then
@@ -188,7 +188,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
           Dim ParentHierarchy As ParserHierarchy = Nothing
           Dim ParentCaption As String = Nothing
           For Each ParentMember In CType(SegmentationOptions.SummaryColumnMemberNames, List(Of ParserObject))
-            ParentHierarchy = CType(ParentMember.Hierarchy, ParserHierarchy)
+            ParentHierarchy = CType(ParentMember.ParserHierarchy, ParserHierarchy)
             If ParentHierarchy IsNot Nothing Then
               ParentCaption = CStr(ParentHierarchy.GetCaption(""))
               If Not String.IsNullOrEmpty(ParentCaption) Then
