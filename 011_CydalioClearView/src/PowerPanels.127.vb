@@ -64,9 +64,9 @@ Partial Public Class PowerPanels
         pp = DirectCast(RNB.Tag, PivotParameter)
         ' Only integer and decimal parameters are taken from a numeric box. Other parameter types
         ' are left unchanged.
-        Select Case pp.ParameterType
+        Select Case pp.Type
             Case PivotParameterTypeEnum.IntegerValue
-                pp.Value = RNB.Value
+                pp.CurrentValue = RNB.Value
             Case PivotParameterTypeEnum.DecimalValue
                 sNumber = RNB.Value
 
@@ -78,7 +78,7 @@ Partial Public Class PowerPanels
                     bComma = sNumber.Contains(",")
                     If bComma Then sNumber = Replace(sNumber, ",", ".")
                 End If
-                pp.Value = sNumber
+                pp.CurrentValue = sNumber
         End Select
     End Sub
 
@@ -114,7 +114,7 @@ Partial Public Class PowerPanels
         RBT = DirectCast(RCB.SelectedItem, RibbonButton)
         pp = DirectCast(RCB.Tag, PivotParameter)
         ' The parameter receives the caption of the chosen item, not its index.
-        pp.Value = RBT.Text
+        pp.CurrentValue = RBT.Text
     End Sub
 
     ''' <summary>

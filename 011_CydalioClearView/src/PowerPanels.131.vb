@@ -269,10 +269,10 @@ Partial Public Class PowerPanels
       Dim rGroup As New ReportGroupType("Group 1")
       ' The report holds one sheet with one group and one OLAP panel, all bound to the active
       ' pivot's ID.
-      Dim r1 As New ReportPanelType(QueryTypeEnum.RPT_OLAP, myPivot.PivotID, "PowerPanel 1", QueryUsageMode.USED_BY_ANALYSIS)
+      Dim r1 As New ReportPanelType(QueryTypeEnum.MDXQuery, myPivot.PivotID, "PowerPanel 1", QueryUsageMode.USED_BY_ANALYSIS)
 
-      rGroup.Panels.Add(r1)
-      SheetType.Groups.Add(rGroup)
+      rGroup.ReportPanelTypes.Add(r1)
+      SheetType.ReportGroupTypes.Add(rGroup)
       SheetTypes.Add(SheetType)
 
       Dim myDockDocument As New DockMultiReport(Me, SheetTypes)

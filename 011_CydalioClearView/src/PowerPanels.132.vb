@@ -40,13 +40,13 @@ Partial Public Class PowerPanels
             Select Case True
                 ' Identity match against the ribbon's own buttons is tried first.
                 Case MySender Is RBHistoryPrevious
-                    objDocument.GoPrevious()
+                    objDocument.MovePrevious()
                 Case MySender Is RBHistoryNext
-                    objDocument.GoNext()
+                    objDocument.MoveNext()
                 Case MySender Is RBHistoryFirst
-                    objDocument.GoFirst()
+                    objDocument.MoveFirst()
                 Case MySender Is RBHistoryLast
-                    objDocument.GoLast()
+                    objDocument.MoveLast()
                 ' Fallback for a different RibbonButton instance that carries the same Name as a
                 ' history button. The type test is exact, so subclasses of RibbonButton fall
                 ' through and do nothing.
@@ -55,13 +55,13 @@ Partial Public Class PowerPanels
 
                     Select Case strMenuName
                         Case RBHistoryPrevious.Name
-                            objDocument.GoPrevious()
+                            objDocument.MovePrevious()
                         Case RBHistoryNext.Name
-                            objDocument.GoNext()
+                            objDocument.MoveNext()
                         Case RBHistoryFirst.Name
-                            objDocument.GoFirst()
+                            objDocument.MoveFirst()
                         Case RBHistoryLast.Name
-                            objDocument.GoLast()
+                            objDocument.MoveLast()
                     End Select
             End Select
         End If
@@ -93,10 +93,10 @@ Partial Public Class PowerPanels
         End Select
 
         If objDocument IsNot Nothing Then
-            RBHistoryPrevious.Enabled = objDocument.CanGoPrevious
-            RBHistoryNext.Enabled = objDocument.CanGoNext
-            RBHistoryFirst.Enabled = objDocument.CanGoFirst
-            RBHistoryLast.Enabled = objDocument.CanGoLast
+            RBHistoryPrevious.Enabled = objDocument.IsMovePreviousEnabled
+            RBHistoryNext.Enabled = objDocument.IsMoveNextEnabled
+            RBHistoryFirst.Enabled = objDocument.IsMoveFirstEnabled
+            RBHistoryLast.Enabled = objDocument.IsMoveLastEnabled
         End If
     End Sub
 #End Region

@@ -33,12 +33,12 @@ Partial Public Class PowerPanels
 					mySheet = New Cydalio.Solutions.ReportSheetType("Sheet 1", Solution)
 					myGroup = New Cydalio.Solutions.ReportGroupType("Group 1")
 					myPanel = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.WebBrowser, Nothing, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Normal)
-					myGroup.Reports.Add(myPanel)
-					mySheet.Groups.Add(myGroup)
+					myGroup.ReportPanelTypes.Add(myPanel)
+					mySheet.ReportGroupTypes.Add(myGroup)
 					myReportSheetTypes.Add(mySheet)
 
 					If Not String.IsNullOrEmpty(X.Name) Then
-						myPanel.Title = X.Name
+						myPanel.Text = X.Name
 					End If
 					' The panel carries the action itself in Tag; the title falls back to
 					' "PowerPanel 1" when the action has no name.
@@ -82,13 +82,13 @@ Partial Public Class PowerPanels
 			myReportSheetTypes = New Cydalio.Solutions.ReportSheetTypes
 			mySheet = New Cydalio.Solutions.ReportSheetType("Sheet 1", CurrentSolution)
 			myGroup = New Cydalio.Solutions.ReportGroupType("Group 1")
-			myPanel = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.ReportingServices, Nothing, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Normal)
-			myGroup.Reports.Add(myPanel)
-			mySheet.Groups.Add(myGroup)
+			myPanel = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.ReportViewer, Nothing, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Normal)
+			myGroup.ReportPanelTypes.Add(myPanel)
+			mySheet.ReportGroupTypes.Add(myGroup)
 			myReportSheetTypes.Add(mySheet)
 
 			If Not String.IsNullOrEmpty(MyReport.Name) Then
-				myPanel.Title = MyReport.Name
+				myPanel.Text = MyReport.Name
 			End If
 			myPanel.Tag = MyReport
 

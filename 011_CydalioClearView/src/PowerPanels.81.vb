@@ -38,7 +38,7 @@ Partial Public Class PowerPanels
         If PivotTable Is Nothing Then Exit Sub
         ' Only pivot tables in the default query usage mode can change source or open the MDX
         ' designer.
-        If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Default Then Exit Sub
+        If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Standard Then Exit Sub
         If PivotTable.QueryDataSource Is Nothing Then Exit Sub
         If PivotTable.QueryDataSource.Cube Is Nothing Then Exit Sub
 
@@ -80,7 +80,7 @@ Partial Public Class PowerPanels
         PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
         If PivotTable.PivotTablePanel Is Nothing Then Exit Sub
-        If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Default Then Exit Sub
+        If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Standard Then Exit Sub
 
         PowerMDXDesigner = New PowerMDXDesigner(Me, PivotTable.QueryDataSource)
         Try
