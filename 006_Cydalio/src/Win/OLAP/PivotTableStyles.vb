@@ -233,6 +233,13 @@ Public Enum PivotTableStyles
     Style_FixedColumn = Style_DataGraph + 20
     Style_FixedColumnHeader = Style_DataGraph + 21
     Style_FixedColumnHeaderParent = Style_DataGraph + 22
+    Excel = Style_DataGraph + 23
+    Excel_Bold = Style_DataGraph + 24
+    HTML = Style_DataGraph + 25
+    HTML_Bold = Style_DataGraph + 26
+    XML = Style_DataGraph + 27
+    Report = Style_DataGraph + 28
+    Report_Bold = Style_DataGraph + 29
 End Enum
 
 ''' <summary>
