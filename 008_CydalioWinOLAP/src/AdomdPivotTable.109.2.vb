@@ -294,7 +294,7 @@ Partial Public Class AdomdPivotTable
                 ' Exclusions and actions are offered only when the cell has a value, a
                 ' formatted value and a visible measure. A header-like or empty cell gets
                 ' member items only.
-                If .Cell IsNot Nothing AndAlso .Cell.Value IsNot Nothing AndAlso .Cell.FormattedValue IsNot Nothing AndAlso .Measure IsNot Nothing AndAlso .Measure.Visible Then
+                If .Cell IsNot Nothing AndAlso .Cell.Value IsNot Nothing AndAlso .Cell.FormattedValue IsNot Nothing AndAlso .PivotMeasure IsNot Nothing AndAlso .PivotMeasure.Visible Then
 
                     ' This avoids a leading separator when the cell had no members.
                     If PopupMenu.Items.Count > 0 Then
@@ -307,7 +307,7 @@ Partial Public Class AdomdPivotTable
 
                     ' Actions are looked up by the measure's unique name at cell scope, for
                     ' every invocation type.
-                    MyActions = Me.SourceCube.GetActions(.Measure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cell, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
+                    MyActions = Me.SourceCube.GetActions(.PivotMeasure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cell, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
 
                     ' A Nothing or empty action list adds neither the separator nor the
                     ' submenu.
@@ -344,8 +344,8 @@ Partial Public Class AdomdPivotTable
                                 ' If none of the cell's members is a measure, the cell's own
                                 ' measure is used instead. This way a drill-through action
                                 ' always carries at least one measure.
-                                If MyAction.Measures.Count = 0 AndAlso .Measure IsNot Nothing Then
-                                    MyAction.Measures.Add(.Measure.UniqueName)
+                                If MyAction.Measures.Count = 0 AndAlso .PivotMeasure IsNot Nothing Then
+                                    MyAction.Measures.Add(.PivotMeasure.UniqueName)
                                 End If
 
                             End If

@@ -296,8 +296,8 @@ Partial Public Class AdomdPivotTable
         If Cell.Coordinates IsNot Nothing Then
             If Cell.Coordinates.RowTuple IsNot Nothing Then
                 If Cell.Coordinates.ColumnTuple IsNot Nothing Then
-                    If Cell.Measure IsNot Nothing Then
-                        If Cell.Measure.IsEnabled Then
+                    If Cell.PivotMeasure IsNot Nothing Then
+                        If Cell.PivotMeasure.IsEnabled Then
 
                             ' This separator is added only after existing items, so a menu
                             ' never starts with a separator.
@@ -311,7 +311,7 @@ Partial Public Class AdomdPivotTable
 
                             ' Actions are looked up by the measure's unique name, at cell
                             ' scope, for every invocation type.
-                            DrillThroughActions = CType(Me.Cube.GetActions(Cell.Measure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cell, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All), Cydalio.Connectors.Olap.Actions)
+                            DrillThroughActions = CType(Me.Cube.GetActions(Cell.PivotMeasure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cell, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All), Cydalio.Connectors.Olap.Actions)
 
                             If DrillThroughActions IsNot Nothing Then
                                 If DrillThroughActions.Count > 0 Then
@@ -346,8 +346,8 @@ Partial Public Class AdomdPivotTable
                                             ' If no cell member was a measure, the cell's own
                                             ' measure is used. Every drill-through action then
                                             ' gets at least one measure.
-                                            If DrillThroughAction.Measures.Count = 0 AndAlso Cell.Measure IsNot Nothing Then
-                                                Call DrillThroughAction.Measures.Add(Cell.Measure.UniqueName)
+                                            If DrillThroughAction.Measures.Count = 0 AndAlso Cell.PivotMeasure IsNot Nothing Then
+                                                Call DrillThroughAction.Measures.Add(Cell.PivotMeasure.UniqueName)
                                             End If
 
                                         End If

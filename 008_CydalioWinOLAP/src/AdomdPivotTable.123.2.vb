@@ -119,7 +119,7 @@ Partial Public Class AdomdPivotTable
                         mSourceHierarchy = CType(MyDataObject, Measure).Hierarchy
                         mDragObject.Source = CType(MyDataObject, Measure)
                     Case MyDataObject.GetType() Is GetType(PivotFilter)
-                        mSourceHierarchy = CType(MyDataObject, PivotFilter).Hierarchy
+                        mSourceHierarchy = CType(MyDataObject, PivotFilter).Heirarchy
                         mDragObject.Source = CType(MyDataObject, PivotFilter)
                     Case MyDataObject.GetType() Is GetType(CalculatedMember)
                         mSourceHierarchy = CType(MyDataObject, CalculatedMember).Hierarchy
@@ -239,7 +239,7 @@ Partial Public Class AdomdPivotTable
                         mPivotSourceHierarchy = CType(MyDataObject, Measure).Hierarchy
                         mDragObject.Source = CType(MyDataObject, Measure)
                     Case MyDataObject.GetType() Is GetType(PivotFilter)
-                        mPivotSourceHierarchy = CType(MyDataObject, PivotFilter).Hierarchy
+                        mPivotSourceHierarchy = CType(MyDataObject, PivotFilter).Heirarchy
                         mDragObject.Source = CType(MyDataObject, PivotFilter)
                     Case MyDataObject.GetType() Is GetType(CalculatedMember)
                         mPivotSourceHierarchy = CType(MyDataObject, CalculatedMember).Hierarchy

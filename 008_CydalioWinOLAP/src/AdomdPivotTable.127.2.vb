@@ -27,8 +27,8 @@ Partial Public Class AdomdPivotTable
         Dim FilterObject As ParserObject = Nothing
 
         If MyPivotFilter Is Nothing Then Return strOutput
-        If MyPivotFilter.Hierarchy Is Nothing Then Return strOutput
-        ItemHier = CType(MyPivotFilter.Hierarchy, Hierarchy)
+        If MyPivotFilter.Heirarchy Is Nothing Then Return strOutput
+        ItemHier = CType(MyPivotFilter.Heirarchy, Hierarchy)
         If ItemHier Is Nothing Then Return strOutput
 
         ItemSubSelection = New ParserObjects
@@ -117,7 +117,7 @@ Partial Public Class AdomdPivotTable
         ' a cancelled or empty dialog keeps the current filter.
         If ItemSubSelection Is Nothing Then Return strOutput
         If ItemSubSelection.Count > 0 Then
-            ParserBuilder.WhereClause.RemoveFilter(MyPivotFilter.Hierarchy)
+            ParserBuilder.WhereClause.RemoveFilter(MyPivotFilter.Heirarchy)
         Else
             Return strOutput
         End If

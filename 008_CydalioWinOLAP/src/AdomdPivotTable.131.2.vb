@@ -283,10 +283,10 @@ Partial Public Class AdomdPivotTable
                                     For Each SlicerFilter As PivotFilter In SlicerFilters
                                         Dim FilterMembers As Members = GetFilterMembers(SlicerFilter)
                                         If FilterMembers IsNot Nothing AndAlso FilterMembers.Count > 0 Then
-                                            Dim FilterHierarchyObject As ParserHierarchy = ParserQuery.Slicer.Hierarchies.Item(SlicerFilter.Hierarchy.UniqueName)
+                                            Dim FilterHierarchyObject As ParserHierarchy = ParserQuery.Slicer.Hierarchies.Item(SlicerFilter.Heirarchy.UniqueName)
                                             If FilterHierarchyObject IsNot Nothing Then
                                                 Dim FilterCalculatedMembers As CalculatedMembers = ParserQuery.Slicer.GetCalculatedMembers(FilterHierarchyObject)
-                                                IsolateMoreDialog.AddFilterHierarchy(SlicerFilter.Hierarchy, FilterMembers, FilterCalculatedMembers)
+                                                IsolateMoreDialog.AddFilterHierarchy(SlicerFilter.Heirarchy, FilterMembers, FilterCalculatedMembers)
                                             End If
                                         End If
                                     Next

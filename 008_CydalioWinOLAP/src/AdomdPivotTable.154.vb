@@ -133,7 +133,7 @@ Partial Public Class AdomdPivotTable
                 nCube = CType(PivotObj.Source, Cydalio.Connectors.Olap.Measure).Hierarchy
             Case PivotObj.Source.GetType Is GetType(PivotFilter)
                 strUniqueName = CType(PivotObj.Source, PivotFilter).UniqueName
-                nCube = CType(PivotObj.Source, PivotFilter).Hierarchy
+                nCube = CType(PivotObj.Source, PivotFilter).Heirarchy
             Case PivotObj.Source.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
                 strUniqueName = CType(PivotObj.Source, Cydalio.Connectors.Olap.CalculatedMember).UniqueName
                 nCube = CType(PivotObj.Source, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy

@@ -299,7 +299,7 @@ Partial Public Class AdomdPivotTable
                     ' The label joins the row's member captions with "|", for example
                     ' "2020|Bikes".
                     Dim str As String = String.Empty
-                    For Each myRangeRowMember As RangeRowMember In myRangeRow.Members
+                    For Each myRangeRowMember As RangeRowMember In myRangeRow.RangeRowMembers
                         If (Not String.IsNullOrEmpty(str)) Then
                             str = str & "|"
                         End If

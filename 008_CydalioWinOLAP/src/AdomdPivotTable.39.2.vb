@@ -31,7 +31,7 @@ Partial Public Class AdomdPivotTable
             Return MyMembers
         End If
 
-        If MyFilter.Hierarchy Is Nothing Then
+        If MyFilter.Heirarchy Is Nothing Then
             Return MyMembers
         End If
 
@@ -77,7 +77,7 @@ Partial Public Class AdomdPivotTable
                                         ' against the hierarchy id, but the member added is
                                         ' looked up by ParentId, so one the cube lacks adds
                                         ' nothing.
-                                        If MyOP.Parent.Name.Equals(MyFilter.Hierarchy.Id) Then
+                                        If MyOP.Parent.Name.Equals(MyFilter.Heirarchy.Id) Then
 
                                             Dim MyAddMember As Member = Me.Cube.GetMember(MyOP.ParentId)
 

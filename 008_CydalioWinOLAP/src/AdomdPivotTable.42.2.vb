@@ -34,7 +34,7 @@ Partial Public Class AdomdPivotTable
         myPivotCell = CType(GetPivotCell(MyMouseRow, MyMouseCol), AdomdPivotCell)
         If myPivotCell Is Nothing Then Return String.Empty
         ' The title needs the measure caption, so a cell without a measure gets no tooltip.
-        If myPivotCell.Measure Is Nothing Then Return String.Empty
+        If myPivotCell.PivotMeasure Is Nothing Then Return String.Empty
 
         MyString = String.Empty
 
@@ -44,7 +44,7 @@ Partial Public Class AdomdPivotTable
         MyString = MyString & "<td><b><parm>@Title</parm></b></td></tr></table>"
         ' At this point only the title fragment has been built, so the replace cannot touch
         ' text added later. The caption is inserted as is.
-        MyString = Replace(MyString, "@Title", myPivotCell.Measure.Caption)
+        MyString = Replace(MyString, "@Title", myPivotCell.PivotMeasure.Caption)
 
         'Display the cell value if present
         If Not myPivotCell.Cell Is Nothing Then
@@ -78,13 +78,13 @@ Partial Public Class AdomdPivotTable
             MyString = MyString & "</li>"
         End If
 
-        If myPivotCell.ColumnMembers.Count > 0 Then
+        If myPivotCell.ColMembers.Count > 0 Then
 
             MyString = MyString & "<parm><hr noshade size=1 style='margin:1' color=#808080></parm>"
             MyString = MyString & "<li>Column Members"
             MyString = MyString & "<ul>"
 
-            For Each myColumnMember In myPivotCell.ColumnMembers
+            For Each myColumnMember In myPivotCell.ColMembers
                 MyString = MyString & "<li><b>" & myColumnMember.Caption & "</b></li>"
             Next
 

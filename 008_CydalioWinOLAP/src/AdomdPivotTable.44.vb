@@ -231,7 +231,7 @@ Partial Public Class AdomdPivotTable
                     End If
                     ' Row labels join member texts with "|", for example "2004|North".
                     RowName = String.Empty
-                    For Each MyRowMember In MyRow.Members
+                    For Each MyRowMember In MyRow.RangeRowMembers
                         If RowName <> "" Then RowName = RowName & "|"
                         RowName = RowName & MyRowMember.ToString
                     Next

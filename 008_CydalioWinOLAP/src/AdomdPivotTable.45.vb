@@ -277,7 +277,7 @@ Partial Public Class AdomdPivotTable
                             ' The row label joins the member captions with "|" in row member
                             ' order; for example, captions North and Bikes give "North|Bikes".
                             Dim genRowKey As String = String.Empty
-                            For Each rngmbr As RangeRowMember In rng.Members
+                            For Each rngmbr As RangeRowMember In rng.RangeRowMembers
                                 If Not String.IsNullOrEmpty(genRowKey) Then genRowKey = genRowKey & "|"
                                 genRowKey = genRowKey & rngmbr.Caption
                             Next

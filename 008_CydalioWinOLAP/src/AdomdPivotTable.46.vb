@@ -210,7 +210,7 @@ Partial Public Class AdomdPivotTable
                                                                         ' members get identical member lists.
                                                                         If Not String.Equals(member.LN, "[Measures].[MeasuresLevel]") Then
 
-                                                                            graphRow.Members.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Rows))
+                                                                            graphRow.RangeRowMembers.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Rows))
 
                                                                         End If
 
@@ -218,7 +218,7 @@ Partial Public Class AdomdPivotTable
 
                                                                     For Each member As Cydalio.Olap.Data.StaticMember In colMembers
 
-                                                                        graphRow.Members.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Columns))
+                                                                        graphRow.RangeRowMembers.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Columns))
 
                                                                     Next
 
@@ -226,7 +226,7 @@ Partial Public Class AdomdPivotTable
                                                                     ' value below is written to that row. A row with no
                                                                     ' members is never added to graphRows, so its value
                                                                     ' is not charted.
-                                                                    If graphRow.Members.Count > 0 Then graphRow = graphRows.Add(graphRow, True)
+                                                                    If graphRow.RangeRowMembers.Count > 0 Then graphRow = graphRows.Add(graphRow, True)
 
                                                                     Dim cellValue As Object = Me.GetData(index, dataColIndex)
 
@@ -296,7 +296,7 @@ Partial Public Class AdomdPivotTable
 
                                                                     For Each member As Cydalio.Olap.Data.StaticMember In rowMembers
 
-                                                                        graphRow.Members.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Rows))
+                                                                        graphRow.RangeRowMembers.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Rows))
 
                                                                     Next
 
@@ -307,13 +307,13 @@ Partial Public Class AdomdPivotTable
                                                                         ' the row side in the Rows case.
                                                                         If Not String.Equals(member.LN, "[Measures].[MeasuresLevel]") Then
 
-                                                                            graphRow.Members.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Columns))
+                                                                            graphRow.RangeRowMembers.Add(New RangeRowMember(member, Cydalio.Olap.Data.PivotAxisIndex.Columns))
 
                                                                         End If
 
                                                                     Next
 
-                                                                    If graphRow.Members.Count > 0 Then graphRow = graphRows.Add(graphRow, True)
+                                                                    If graphRow.RangeRowMembers.Count > 0 Then graphRow = graphRows.Add(graphRow, True)
 
                                                                     Dim cellValue As Object = Me.GetData(index, dataColIndex)
 
@@ -388,7 +388,7 @@ Partial Public Class AdomdPivotTable
                                                         ' example, "Europe|Bikes".
                                                         Dim labelText As String = String.Empty
 
-                                                        For Each rowMember As RangeRowMember In graphRow.Members
+                                                        For Each rowMember As RangeRowMember In graphRow.RangeRowMembers
 
                                                             If Not String.IsNullOrEmpty(labelText) Then
 

@@ -157,7 +157,7 @@ cont:
 
                                         If mbrs.Count > 0 Then
 
-                                            tPH = _PivotEngine.CubeEngine.WithMember.GetHierarchy(_pvtFilter.Hierarchy.Caption)
+                                            tPH = _PivotEngine.CubeEngine.WithMember.GetHierarchy(_pvtFilter.Heirarchy.Caption)
 
                                             ' A filter whose hierarchy caption isn't found in
                                             ' the cube's WithMember set is left out of the

@@ -42,11 +42,11 @@ Partial Public Class AdomdPivotTable
 
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
-            If myCell.Measure Is Nothing = False Then
+            If myCell.PivotMeasure Is Nothing = False Then
                 ' The measure's Tag must be a String or Nothing. Any other type makes CType throw
                 ' here.
-                pe = New PivotException(CType(myCell.Measure.Tag, String))
-                pe.MeasureName = myCell.Measure.Name
+                pe = New PivotException(CType(myCell.PivotMeasure.Tag, String))
+                pe.MeasureName = myCell.PivotMeasure.Name
                 pe.GroupMembers = False
                 pe.ExceptionConnector = PivotExceptionConnector.And
                 pe.CubeName = Me.CubeName
@@ -59,13 +59,13 @@ Partial Public Class AdomdPivotTable
                     pe.MemberName = myCell.Cell.Member.UniqueName
                 End If
                 ' The exception joins the measure's list before DisplayExceptions runs.
-                myCell.Measure.Exceptions.Add(pe)
+                myCell.PivotMeasure.Exceptions.Add(pe)
                 BeginUpdate()
-                DisplayExceptions(CType(myCell.Measure, PivotMeasure), pe)
+                DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
                 EndUpdate()
                 ' Listeners are notified only after EndUpdate, once the grid shows the new
                 ' exception.
-                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.Measure)
+                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.PivotMeasure)
             End If
         End If
 
@@ -101,9 +101,9 @@ Partial Public Class AdomdPivotTable
 
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
-            If myCell.Measure Is Nothing = False Then
-                pe = New PivotException(CType(myCell.Measure.Tag, String))
-                pe.MeasureName = myCell.Measure.Name
+            If myCell.PivotMeasure Is Nothing = False Then
+                pe = New PivotException(CType(myCell.PivotMeasure.Tag, String))
+                pe.MeasureName = myCell.PivotMeasure.Name
                 pe.GroupMembers = False
                 pe.ExceptionConnector = PivotExceptionConnector.Or
                 pe.CubeName = Me.CubeName
@@ -112,11 +112,11 @@ Partial Public Class AdomdPivotTable
                 If myCell.Cell.Member Is Nothing = False Then
                     pe.MemberName = myCell.Cell.Member.UniqueName
                 End If
-                myCell.Measure.Exceptions.Add(pe)
+                myCell.PivotMeasure.Exceptions.Add(pe)
                 BeginUpdate()
-                DisplayExceptions(CType(myCell.Measure, PivotMeasure), pe)
+                DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
                 EndUpdate()
-                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.Measure)
+                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.PivotMeasure)
             End If
         End If
     End Sub
@@ -146,9 +146,9 @@ Partial Public Class AdomdPivotTable
 
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
-            If myCell.Measure Is Nothing = False Then
+            If myCell.PivotMeasure Is Nothing = False Then
                 ' Passes the measure to the Rules action instead of building an exception here.
-                DoAction(PivotTableOperations.Rules, myCell.Measure)
+                DoAction(PivotTableOperations.Rules, myCell.PivotMeasure)
             End If
         End If
     End Sub
@@ -161,31 +161,31 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private Sub PrepareIsolateCellMenus(ByRef MyParentMenu As ToolStripMenuItem, ByVal MyAdomdPivotCell As AdomdPivotCell)
         Dim aTSMI As ToolStripMenuItem
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " >= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxMoreClicked))
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " >= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxMoreClicked))
         aTSMI.Tag = MyAdomdPivotCell
         MyParentMenu.DropDownItems.Add(aTSMI)
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " <= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinMoreClicked))
-        aTSMI.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(aTSMI)
-        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
-
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " > " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxClicked))
-        aTSMI.Tag = MyAdomdPivotCell
-        MyParentMenu.DropDownItems.Add(aTSMI)
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " < " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinClicked))
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " <= " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinMoreClicked))
         aTSMI.Tag = MyAdomdPivotCell
         MyParentMenu.DropDownItems.Add(aTSMI)
         MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
 
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " = " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellEqualClicked))
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " > " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMaxClicked))
         aTSMI.Tag = MyAdomdPivotCell
         MyParentMenu.DropDownItems.Add(aTSMI)
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " <> " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellNotEqualClicked))
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " < " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellMinClicked))
         aTSMI.Tag = MyAdomdPivotCell
         MyParentMenu.DropDownItems.Add(aTSMI)
         MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
 
-        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.Measure.Caption & " ... ", Nothing, New EventHandler(AddressOf IsolateCellCustomClicked))
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " = " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellEqualClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " <> " & MyAdomdPivotCell.Cell.Value.ToString(), Nothing, New EventHandler(AddressOf IsolateCellNotEqualClicked))
+        aTSMI.Tag = MyAdomdPivotCell
+        MyParentMenu.DropDownItems.Add(aTSMI)
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator())
+
+        aTSMI = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption & " ... ", Nothing, New EventHandler(AddressOf IsolateCellCustomClicked))
         aTSMI.Tag = MyAdomdPivotCell
         MyParentMenu.DropDownItems.Add(aTSMI)
 

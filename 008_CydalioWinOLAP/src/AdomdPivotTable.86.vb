@@ -45,12 +45,12 @@ Partial Public Class AdomdPivotTable
         If IsEnabled Then Exit Sub
         MyDDCell = MyDDItem.Tag
 
-        IsEnabled = MyDDCell.Measure Is Nothing
+        IsEnabled = MyDDCell.PivotMeasure Is Nothing
         If IsEnabled Then Exit Sub
 
         QMyCell = Nothing
         MyCellFilter = Nothing
-        mvarDialogIsolateCells = New Source.DialogIsolateCells(MyDDCell.Measure, MyCube)
+        mvarDialogIsolateCells = New Source.DialogIsolateCells(MyDDCell.PivotMeasure, MyCube)
         Try
             ' The dialog opens with both the measure value and the unit value set to the
             ' cell's current value.
@@ -65,7 +65,7 @@ Partial Public Class AdomdPivotTable
                     ' the column axis never share one instance.
                     QMyCell = MyDDCell.GetParserFuntion(MyBase.Cube, "Filter", mvarDialogIsolateCells.MyMeasure, mvarDialogIsolateCells.Measurevalue, mvarDialogIsolateCells.UnitValue)
                 End If
-                fndFunction = MyDDCell.ColumnMembers.Count > 0
+                fndFunction = MyDDCell.ColMembers.Count > 0
                 If fndFunction Then
                     MyCellFilter = MyDDCell.GetParserFuntion(MyBase.Cube, "Filter", mvarDialogIsolateCells.MyMeasure, mvarDialogIsolateCells.Measurevalue, mvarDialogIsolateCells.UnitValue)
                 End If

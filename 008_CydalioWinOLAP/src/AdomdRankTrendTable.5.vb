@@ -67,7 +67,7 @@ Partial Public Class AdomdRankTrendTable
                             Case 1
                                 myTimeMember.PreviousRank = CInt(CLng(Me.GetAdomdCellValue(MyCellSet(myCellOrdinal))))
                             Case 2
-                                myTimeMember.Value = Me.GetAdomdCellValue(MyCellSet(myCellOrdinal))
+                                myTimeMember.ActualValue = Me.GetAdomdCellValue(MyCellSet(myCellOrdinal))
                         End Select
                         myCellOrdinal += 1
                     Next

@@ -141,7 +141,7 @@ Partial Public Class CurrentMemberGraph
                         ' Two decimals, with a leading zero, a minus sign rather than parentheses,
                         ' and digit grouping. For example, 1234.5 gives "1,234.50" and a rank of 3
                         ' gives "3.00".
-                        propnames = Replace(propnames, "@ActualValue", FormatNumber(tmember.Value, 2, TriState.True, TriState.False, TriState.True))
+                        propnames = Replace(propnames, "@ActualValue", FormatNumber(tmember.ActualValue, 2, TriState.True, TriState.False, TriState.True))
                         propnames = Replace(propnames, "@TrendData", FormatNumber(tmember.Rank, 2, TriState.True, TriState.False, TriState.True))
                         HTML = HTML & propnames
 

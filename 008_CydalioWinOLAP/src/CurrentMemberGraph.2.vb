@@ -78,7 +78,7 @@ Partial Public Class CurrentMemberGraph
                 ' Array.SetValue takes the value first, then the indices. The first index (k,
                 ' always 1) is the series and the second (l, from 1) is the point.
                 Me.PivotGraphData.Data.SetValue(MyTS.ActualValue, k, l)
-                Me.PivotGraphData.Data2.SetValue(MyTS.TrendValue, k, l)
+                Me.PivotGraphData.Data2.SetValue(MyTS.TrendData, k, l)
                 ' Label positions are zero-based while data indices start at 1, so point l gets
                 ' label l - 1.
                 Me.PivotGraphData.DataLabels.Add(New PivotGraphLabel(CStr(MyTS.MemberName), CStr(MyTS.MemberName), l - 1))

@@ -25,7 +25,7 @@ Partial Public Class CurrentMemberGraph
             For Each TimeMember As IRSTimeMember In MyCurrentMember.RSTimeMembers
                 Dim k As Integer = 1
                 j += 1
-                Data.Data.SetValue(TimeMember.Value, k, j)
+                Data.Data.SetValue(TimeMember.ActualValue, k, j)
                 Data.DataLabels.Add(New PivotGraphLabel(TimeMember.Caption, TimeMember.Caption, j - 1, Nothing, 0))
             Next
 

@@ -143,7 +143,7 @@ Partial Public Class CurrentMemberGraph
                                         ' for negatives, e.g. 1234.5 -> "1,234.50" and -0.5 ->
                                         ' "-0.50" (separators follow the current culture).
                                         str = Replace(str, "@ActualValue", FormatNumber(tm.ActualValue, 2, TriState.True, TriState.False, TriState.True))
-                                        str = Replace(str, "@TrendData", FormatNumber(tm.TrendValue, 2, TriState.True, TriState.False, TriState.True))
+                                        str = Replace(str, "@TrendData", FormatNumber(tm.TrendData, 2, TriState.True, TriState.False, TriState.True))
                                         html = html & str
 
                                         html = html & "</table>"

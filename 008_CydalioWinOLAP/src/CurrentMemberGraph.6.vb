@@ -162,7 +162,7 @@ Partial Public Class CurrentMemberGraph
                                         ' "-0.50", with separators following the current
                                         ' culture.
                                         TrendValueTemplate = Replace(TrendValueTemplate, "@ActualValue", FormatNumber(TimeMember.ActualValue, 2, TriState.True, TriState.False, TriState.True))
-                                        TrendValueTemplate = Replace(TrendValueTemplate, "@TrendData", FormatNumber(TimeMember.TrendValue, 2, TriState.True, TriState.False, TriState.True))
+                                        TrendValueTemplate = Replace(TrendValueTemplate, "@TrendData", FormatNumber(TimeMember.TrendData, 2, TriState.True, TriState.False, TriState.True))
                                         TooltipText = TooltipText & TrendValueTemplate
 
                                         TooltipText = TooltipText & "</table>"
