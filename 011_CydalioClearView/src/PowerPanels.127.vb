@@ -65,9 +65,9 @@ Partial Public Class PowerPanels
         ' Only integer and decimal parameters are taken from a numeric box. Other parameter types
         ' are left unchanged.
         Select Case pp.Type
-            Case PivotParameterTypeEnum.IntegerValue
+            Case PivotParameterTypeEnum.ParamLong
                 pp.CurrentValue = RNB.Value
-            Case PivotParameterTypeEnum.DecimalValue
+            Case PivotParameterTypeEnum.ParamDouble
                 sNumber = RNB.Value
 
                 ' Only text that IsNumeric rejects under the current culture has its commas turned
@@ -133,10 +133,10 @@ Partial Public Class PowerPanels
         oQuery = Nothing
         bReturn = pvt IsNot Nothing
         If bReturn = True Then oQuery = pvt
-        ' Without any queries there is nothing to edit, so no dialog opens.
-        bReturn = oQuery IsNot Nothing AndAlso oQuery.Queries.Count > 0
+        ' Without any parameters there is nothing to run with them.
+        bReturn = oQuery IsNot Nothing AndAlso oQuery.PivotParameters.Count > 0
         If bReturn = False Then Exit Sub
-        Call oQuery.ShowParameterForm()
+        Call oQuery.ExecuteParameters()
     End Sub
 
     Private Sub OnMenuParameterExecuteLinked(ByVal MySender As Object, ByVal e As EventArgs)
@@ -148,10 +148,10 @@ Partial Public Class PowerPanels
         If bReturn = True Then
             Exit Sub
         Else
-            bReturn = iDocument.Queries.Count <= 0
+            bReturn = iDocument.LinkedParameters.Count <= 0
             If bReturn = True Then Exit Sub 'if no parameter
         End If
-        Call iDocument.ShowLinkedParameterForm()
+        Call CType(iDocument, Cydalio.Win.OLAP.Source.CVMultiReport).ExecuteParameters()
     End Sub
 
 #End Region

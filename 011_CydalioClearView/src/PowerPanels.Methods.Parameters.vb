@@ -76,8 +76,8 @@ Partial Public Class PowerPanels
     RMParameterEdit.Text = "Edit"
     RMParameterRemove.Text = "Remove"
 
-    If MyPivotTable.Parameters.Count > 0 Then
-      For Each myParam In MyPivotTable.Parameters
+    If MyPivotTable.PivotParameters.Count > 0 Then
+      For Each myParam In MyPivotTable.PivotParameters
         myEdit = New CVRibbonButton
         myRemove = New CVRibbonButton
         myEdit.Text = myParam.Name
@@ -95,7 +95,7 @@ Partial Public Class PowerPanels
         AddHandler myRemove.Click, AddressOf OnMenuParameterRemove
       Next
 
-      For Each myPanelParam As Solutions.PivotParameter In MyPivotTable.Parameters
+      For Each myPanelParam As Solutions.PivotParameter In MyPivotTable.PivotParameters
         RGParametersList.Items.Add(GetParameterToolBar(myPanelParam, False, Nothing))
       Next
     End If
@@ -162,7 +162,7 @@ Partial Public Class PowerPanels
         ' Linked entries whose ID gives Nothing here are skipped and get no toolbar.
         MyParam = myDoc.Parameters(myLinkedParameter.ID)
         If MyParam IsNot Nothing Then
-          RGLinkedParameters.Items.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.Parameters))
+          RGLinkedParameters.Items.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.LinkedParameters))
         End If
       Next
 
