@@ -29,7 +29,7 @@ Partial Public Class AdomdPivotTable
                 AxisMembers = CType(Me.Query.Rows.Members(MyHierarchy.UniqueName), ParserObjects)
         End Select
         Using Dialog As New Source.DialogDesignHierarchy(Me, MyHierarchy, Me.PivotData, Me.ImageList, Me.ColorSchema, Me)
-            If MyHierarchy.IsParentChild Then
+            If MyHierarchy.IsParentChildHierarchy Then
                 Dialog.LoadParentChildMembers(AxisMembers)
             Else
                 Dialog.LoadMembers(AxisMembers)

@@ -232,7 +232,7 @@ Partial Public Class AdomdPivotTable
         End If
 
         'properties
-        If fParentLevel.Properties IsNot Nothing AndAlso fParentLevel.Properties.Count > 0 Then
+        If fParentLevel.LevelProperties IsNot Nothing AndAlso fParentLevel.LevelProperties.Count > 0 Then
             Me.PopupMenu.Items.Add(New ToolStripSeparator)
             menuItem = New ToolStripMenuItem("")
             menuItem.Image = Me.ImageList.Images(18)

@@ -369,7 +369,7 @@ Partial Public Class AdomdPivotTable
                     'finding merged caption ranges in the column header area
                     oResultRanges = New PivotRanges()
                     For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                        If Not hh.Hierarchy.IsMeasureHierarchy AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
                             iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
                             For Each lvl In hh.PivotLevels
                                 iSpanEnd = 0
@@ -477,7 +477,7 @@ Partial Public Class AdomdPivotTable
                     ' The Else branch restyles every cell.
                     If Me.HeaderPivotRanges.Count > 0 Then
                         For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                            If Not hh.Hierarchy.IsMeasureHierarchy AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
                                 iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
                                 For Each lvl In hh.PivotLevels
                                     For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
@@ -524,7 +524,7 @@ Partial Public Class AdomdPivotTable
                         Next hh
                     Else
                         For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                            If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                            If Not hh.Hierarchy.IsMeasureHierarchy AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
                                 iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
                                 For Each lvl In hh.PivotLevels
                                     For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
@@ -579,7 +579,7 @@ Partial Public Class AdomdPivotTable
                     ' expanded, and raw members with children are also styled expanded on this
                     ' axis, whereas the row axis styles them collapsed.
                     For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
-                        If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
+                        If Not hh.Hierarchy.IsMeasureHierarchy AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 1 Then
                             For Each lvl In hh.PivotLevels
                                 For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
                                     oUserData = GetUserData(lvl.Index, iCol)
@@ -614,7 +614,7 @@ Partial Public Class AdomdPivotTable
                 For Each hh As PivotHierarchy In Me.Pivot.Axes(0).Hierarchies
                     ' The count check here is > 0, so single-level hierarchies are checked
                     ' too, unlike the merging passes, which need more than one level.
-                    If Not hh.Hierarchy.IsMeasures AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 0 Then
+                    If Not hh.Hierarchy.IsMeasureHierarchy AndAlso hh.IsVisible AndAlso hh.PivotLevels.Count > 0 Then
                         iLastLevel = hh.PivotLevels(hh.PivotLevels.Count - 1).Index
                         For Each lvl In hh.PivotLevels
                             For iCol = startCol To startCol + Me.Pivot.ColumnCount - 1
@@ -1033,7 +1033,7 @@ Partial Public Class AdomdPivotTable
 
                         If Me.RowPivotRanges.Count > 0 Then
                             For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                                If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                                If Not rh.Hierarchy.IsMeasureHierarchy AndAlso rh.PivotLevels.Count > 1 Then
                                     iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
                                     For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
@@ -1077,7 +1077,7 @@ Partial Public Class AdomdPivotTable
                             Next rh
                         Else
                             For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                                If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                                If Not rh.Hierarchy.IsMeasureHierarchy AndAlso rh.PivotLevels.Count > 1 Then
                                     iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
                                     For Each lvl In rh.PivotLevels
                                         For iRow = startRow To startRow + Me.Pivot.RowCount - 1
@@ -1127,7 +1127,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     Else
                         For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                            If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 1 Then
+                            If Not rh.Hierarchy.IsMeasureHierarchy AndAlso rh.PivotLevels.Count > 1 Then
                                 For Each lvl In rh.PivotLevels
                                     For iRow = startRow To startRow + Me.Pivot.RowCount - 1
                                         oUserData = GetUserData(iRow, lvl.Index)
@@ -1165,7 +1165,7 @@ Partial Public Class AdomdPivotTable
                     If Me.Pivot.Axes.Count > 1 Then
                         'hiding rows whose last level carries no member of its own
                         For Each rh As PivotHierarchy In Me.Pivot.Axes(1).Hierarchies
-                            If Not rh.Hierarchy.IsMeasures AndAlso rh.PivotLevels.Count > 0 Then
+                            If Not rh.Hierarchy.IsMeasureHierarchy AndAlso rh.PivotLevels.Count > 0 Then
                                 iLastLevel = rh.PivotLevels(rh.PivotLevels.Count - 1).Index
                                 ' For a hidden hierarchy, every row with a PivotMember at any
                                 ' of its levels is hidden, without checking ranges.
@@ -1237,9 +1237,9 @@ Partial Public Class AdomdPivotTable
                                 Select Case True
                                     Case sHierarchy.IsTimeHierarchy
                                         ApplyPivotStyle(startRow - 1, iCounter, Me.Report.PivotStyles(cPivotStyleType.TimeHierarchyHeader))
-                                    Case sHierarchy.IsMeasures
+                                    Case sHierarchy.IsMeasureHierarchy
                                         ApplyPivotStyle(startRow - 1, iCounter, Me.Report.PivotStyles(cPivotStyleType.MeasuresHierarchyHeader))
-                                    Case sHierarchy.IsParentChild
+                                    Case sHierarchy.IsParentChildHierarchy
                                         ApplyPivotStyle(startRow - 1, iCounter, Me.Report.PivotStyles(cPivotStyleType.ParentChildHierarchyHeader))
                                     Case Else
                                         ApplyPivotStyle(startRow - 1, iCounter, Me.Report.PivotStyles(cPivotStyleType.HierarchyHeader))

@@ -30,7 +30,7 @@ Partial Public Class AdomdPivotTable
     Try
       With DialogDesignHierarchy
         ' Parent-child hierarchies are shown as a tree, others as a flat list.
-        If MyHierarchy.IsParentChild Then
+        If MyHierarchy.IsParentChildHierarchy Then
           .LoadTreeMembers(HierarchyObjects)
         Else
           .LoadListMembers(HierarchyObjects)

@@ -51,7 +51,7 @@ Partial Public Class AdomdPivotTable
             End If
 
             If currentMember IsNot Nothing Then
-                cubeMember = CType(Me.Cube.FindMember(currentMember.UniqueName), Member)
+                cubeMember = CType(Me.Cube.MemberFromUniqueName(currentMember.UniqueName), Member)
                 bMemberFound = cubeMember IsNot Nothing
             End If
         End If
@@ -66,7 +66,7 @@ Partial Public Class AdomdPivotTable
                     If mvarParserBuilder IsNot Nothing AndAlso mvarParserBuilder.Filters.Items IsNot Nothing AndAlso mvarParserBuilder.Filters.Items.Count > 0 Then
                         For Each ParserObject As ParserObject In mvarParserBuilder.Filters.Items
                             If ParserObject.ParserHierarchy.UniqueName.Equals(hierarchy.UniqueName) Then
-                                filterMember = CType(Me.Cube.FindMember(ParserObject.UniqueName), Member)
+                                filterMember = CType(Me.Cube.MemberFromUniqueName(ParserObject.UniqueName), Member)
                                 If filterMember IsNot Nothing Then
                                     members.Add(filterMember)
                                 End If

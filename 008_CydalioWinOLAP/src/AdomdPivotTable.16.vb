@@ -146,11 +146,11 @@ Partial Public Class AdomdPivotTable
                                 ' measures hierarchy gets the measures icon even if it is also
                                 ' flagged as time or parent-child.
                                 Select Case True
-                                    Case mParentHierarchy.IsMeasures
+                                    Case mParentHierarchy.IsMeasureHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(56))
                                     Case mParentHierarchy.IsTimeHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(46))
-                                    Case mParentHierarchy.IsParentChild
+                                    Case mParentHierarchy.IsParentChildHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(55))
                                     Case Else
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(57))
@@ -171,11 +171,11 @@ Partial Public Class AdomdPivotTable
                                 SetData(HeaderRowCount - 1, lCol, " " & mColumnLabel & " ")
 
                                 Select Case True
-                                    Case mChildHierarchy.IsMeasures
+                                    Case mChildHierarchy.IsMeasureHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(56))
                                     Case mChildHierarchy.IsTimeHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(46))
-                                    Case mChildHierarchy.IsParentChild
+                                    Case mChildHierarchy.IsParentChildHierarchy
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(55))
                                     Case Else
                                         SetCellImage(HeaderRowCount - 1, lCol, ImageList.Images(57))

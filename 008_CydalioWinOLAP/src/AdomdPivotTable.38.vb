@@ -21,7 +21,7 @@ Partial Public Class AdomdPivotTable
         ' Flat and 3D charts are read in separate Try blocks. An error in one section does not
         ' stop the other. Charts added before an error stay in the list.
         Try
-            Dim MyPivotQueryXmlNode As XmlNode = MyPivotQuery.PivotGraphXmlNode
+            Dim MyPivotQueryXmlNode As XmlNode = MyPivotQuery.PivotGraphsNode
             ' Exit Try, not Return, so the 3D section below is still read when there are no
             ' flat charts.
             If MyPivotQueryXmlNode Is Nothing Then Exit Try
@@ -97,7 +97,7 @@ Partial Public Class AdomdPivotTable
 
         Me.PivotGraph3DQueries.Clear()
         Try
-            Dim MyPivotQueryXmlNode As XmlNode = MyPivotQuery.PivotGraph3DXmlNode
+            Dim MyPivotQueryXmlNode As XmlNode = MyPivotQuery.PivotGraphs3DNode
             ' Return is enough here because nothing follows this section.
             If MyPivotQueryXmlNode Is Nothing Then Return
             If MyPivotQueryXmlNode.ChildNodes Is Nothing Then Return

@@ -459,7 +459,7 @@ Partial Public Class AdomdPivotTable
                             Me.Filters.Add(vFilter)
                             ' A measure in the slicer counts only when neither axis already holds
                             ' measures.
-                            If vLevel.IsMeasuresLevel AndAlso vSlicerAdded = False Then
+                            If vLevel.IsMeasureLevel AndAlso vSlicerAdded = False Then
                                 vPivotMeasure = Nothing
                                 If Me.PivotMeasures.Count > 0 Then
                                     vPivotMeasure = Me.PivotMeasures.ItemByUniqueName(mbr.UniqueName)

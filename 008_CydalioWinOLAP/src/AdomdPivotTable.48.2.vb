@@ -12,7 +12,7 @@ Partial Public Class AdomdPivotTable
 
         ' OLAP-mode queries are handed off whole. No change notifications are raised from this
         ' branch.
-        If MyPivotQuery.UsageMode = Cydalio.Solutions.QueryUsageMode.OlapQuery Then
+        If MyPivotQuery.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.OlapQuery Then
             Return ParseOlapQuery(MyPivotQuery)
 
         Else

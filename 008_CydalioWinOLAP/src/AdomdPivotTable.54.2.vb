@@ -46,12 +46,12 @@ Partial Public Class AdomdPivotTable
         For Each columnParserHierarchy As ParserHierarchy In Me.QueryParser.ColumnsAxis.Hierarchies
             ' The measures hierarchy is excluded here because measures become their own Fields
             ' further down.
-            If Not columnParserHierarchy.Hierarchy.IsMeasures Then
+            If Not columnParserHierarchy.Hierarchy.IsMeasureHierarchy Then
                 columnHierarchyNames.Add(columnParserHierarchy.Hierarchy.UniqueName)
             End If
         Next
         For Each rowParserHierarchy As ParserHierarchy In Me.QueryParser.RowsAxis.Hierarchies
-            If Not rowParserHierarchy.Hierarchy.IsMeasures Then
+            If Not rowParserHierarchy.Hierarchy.IsMeasureHierarchy Then
                 rowHierarchyNames.Add(rowParserHierarchy.Hierarchy.UniqueName)
             End If
         Next
@@ -432,7 +432,7 @@ Partial Public Class AdomdPivotTable
                     Dim columnLevel As Level = Nothing
                     ' A level that FindLevel cannot resolve gets no grouping, although its
                     ' Field was already written above.
-                    columnLevel = Me.Cube.FindLevel(columnLevelNames.Item(columnFieldIndex))
+                    columnLevel = Me.Cube.LevelFromUniqueName(columnLevelNames.Item(columnFieldIndex))
                     If columnLevel IsNot Nothing Then
                         ' At depth 1 the header shows a fixed caption: the parent hierarchy's
                         ' caption if there is one, else the level's own. It still groups on
@@ -558,7 +558,7 @@ Partial Public Class AdomdPivotTable
             If rowFieldNames.Count > 0 Then
                 For rowFieldIndex As Integer = 0 To rowFieldNames.Count - 1
                     Dim rowLevel As Level = Nothing
-                    rowLevel = Me.Cube.FindLevel(rowLevelNames.Item(rowFieldIndex))
+                    rowLevel = Me.Cube.LevelFromUniqueName(rowLevelNames.Item(rowFieldIndex))
                     If rowLevel IsNot Nothing Then
                         If rowLevel.Depth = 1 Then
                             .WriteStartElement("RowGrouping")

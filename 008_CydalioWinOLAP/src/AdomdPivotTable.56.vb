@@ -114,12 +114,12 @@ Partial Public Class AdomdPivotTable
                 Return RetString
             End If
 
-            If CurrentPivotLevel.Level.Properties Is Nothing Then
+            If CurrentPivotLevel.Level.LevelProperties Is Nothing Then
                 RetString = Xhtml
                 Return RetString
             End If
 
-            If CurrentPivotLevel.Level.Properties.Count <= 0 Then
+            If CurrentPivotLevel.Level.LevelProperties.Count <= 0 Then
                 RetString = Xhtml
                 Return RetString
             End If
@@ -137,7 +137,7 @@ Partial Public Class AdomdPivotTable
 
                     ' Only member properties that are also defined on the pivot level are listed,
                     ' in the member's own order.
-                    If Not CurrentPivotLevel.Level.Properties.Find(CurrentProperty.UniqueName) Is Nothing Then
+                    If Not CurrentPivotLevel.Level.LevelProperties.Find(CurrentProperty.UniqueName) Is Nothing Then
                         HtmlRepeaterRow = "<tr><td><parm>@PropertyName</parm></td><td><b><parm>@PropertyValue</parm></b></td></tr>"
                         HtmlRepeaterRow = Replace(HtmlRepeaterRow, "@PropertyName", CurrentProperty.Name)
                         ' A property with no value shows as an empty cell.

@@ -16,7 +16,7 @@ Partial Public Class AdomdPivotTable
         level = 0
         If isSubtotalExpand Then
             For Each pvTop As Cydalio.Olap.Data.PivotHierarchy In Me.PivotData.PivotAxes(0).PivotHierarchies
-                If pvTop.Hierarchy.IsVisible Then
+                If pvTop.Hierarchy.IsVisble Then
                     level = pvTop.LevelDepth
                 End If
             Next

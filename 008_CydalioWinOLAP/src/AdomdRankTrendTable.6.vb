@@ -26,7 +26,7 @@ Partial Public Class AdomdRankTrendTable
                 PrepareHeader()
             End If
 
-            For Each currentRankMember In mvarRSData.Members
+            For Each currentRankMember In mvarRSData.RSMembers
                 currentRankMember.PrepareCurrentMemberTrend(mvarRSData, mvarCube)
                 WriteCurrentMemberTrend(mvarRSData)
             Next
@@ -57,15 +57,15 @@ Partial Public Class AdomdRankTrendTable
 
             ' Exit Try skips to ResumeGridRedraw. An empty member set leaves a cleared grid but
             ' still raises GridDrawn.
-            If mvarRSData.Members.Count <= 0 Then Exit Try
+            If mvarRSData.RSMembers.Count <= 0 Then Exit Try
 
-            mvarRSData.Members(0).IsSelected = True
+            mvarRSData.RSMembers(0).IsSelected = True
 
-            Rows.Count = mvarRSData.Members.Count + 3
+            Rows.Count = mvarRSData.RSMembers.Count + 3
             ' Each period takes four columns (actual, trend, absolute rank, relative rank), plus
             ' the member column. The layout assumes every member has the first member's periods;
             ' 12 periods give 49 columns.
-            Cols.Count = mvarRSData.Members(0).TimeMembers.Count * 4 + 1
+            Cols.Count = mvarRSData.RSMembers(0).TimeMembers.Count * 4 + 1
             Rows.Fixed = 3
             Cols.Fixed = 1
 
@@ -97,20 +97,20 @@ Partial Public Class AdomdRankTrendTable
             Next
 
             position = 0
-            For index = 0 To mvarRSData.Members(0).TimeMembers.Count - 1
+            For index = 0 To mvarRSData.RSMembers(0).TimeMembers.Count - 1
                 position += 1
                 ' The same caption goes into all four columns of a period so that they merge into
                 ' one period heading.
-                SetData(1, position, mvarRSData.Members(0).TimeMembers(index).Caption)
+                SetData(1, position, mvarRSData.RSMembers(0).TimeMembers(index).Caption)
                 SetCellStyle(1, position, rowHeaderStyle)
                 position += 1
-                SetData(1, position, mvarRSData.Members(0).TimeMembers(index).Caption)
+                SetData(1, position, mvarRSData.RSMembers(0).TimeMembers(index).Caption)
                 SetCellStyle(1, position, rowHeaderStyle)
                 position += 1
-                SetData(1, position, mvarRSData.Members(0).TimeMembers(index).Caption)
+                SetData(1, position, mvarRSData.RSMembers(0).TimeMembers(index).Caption)
                 SetCellStyle(1, position, rowHeaderStyle)
                 position += 1
-                SetData(1, position, mvarRSData.Members(0).TimeMembers(index).Caption)
+                SetData(1, position, mvarRSData.RSMembers(0).TimeMembers(index).Caption)
                 SetCellStyle(1, position, rowHeaderStyle)
             Next
 
@@ -128,37 +128,37 @@ Partial Public Class AdomdRankTrendTable
             memberIndex = 0
             For index = Rows.Fixed To Rows.Count - 1
                 ' Statistics are calculated here because the statistics loop below reads them.
-                mvarRSData.Members(memberIndex).CalculateStatistics()
-                SetData(index, 0, mvarRSData.Members(memberIndex).Caption)
+                mvarRSData.RSMembers(memberIndex).CalculateStatistics()
+                SetData(index, 0, mvarRSData.RSMembers(memberIndex).Caption)
                 SetCellStyle(index, 0, columnHeaderStyle)
-                SetUserData(index, 0, mvarRSData.Members(memberIndex))
+                SetUserData(index, 0, mvarRSData.RSMembers(memberIndex))
                 column = 0
-                For position = 0 To mvarRSData.Members(memberIndex).TimeMembers.Count - 1
+                For position = 0 To mvarRSData.RSMembers(memberIndex).TimeMembers.Count - 1
                     column += 1
                     ' Values show two decimals, use group separators and keep the minus sign;
                     ' 1234.5 shows as "1,234.50" in an English culture.
-                    SetData(index, column, FormatNumber(mvarRSData.Members(memberIndex).TimeMembers(position).ActualValue, 2, TriState.True, TriState.False, TriState.True))
+                    SetData(index, column, FormatNumber(mvarRSData.RSMembers(memberIndex).TimeMembers(position).ActualValue, 2, TriState.True, TriState.False, TriState.True))
                     SetCellStyle(index, column, actualStyle)
                     column += 1
-                    SetData(index, column, FormatNumber(mvarRSData.Members(memberIndex).TimeMembers(position).TrendValue, 2, TriState.True, TriState.False, TriState.True))
+                    SetData(index, column, FormatNumber(mvarRSData.RSMembers(memberIndex).TimeMembers(position).TrendValue, 2, TriState.True, TriState.False, TriState.True))
                     SetCellStyle(index, column, trendStyle)
                     column += 1
-                    SetData(index, column, FormatNumber(mvarRSData.Members(memberIndex).TimeMembers(position).AbsoluteRank, 0, TriState.True, TriState.False, TriState.True))
+                    SetData(index, column, FormatNumber(mvarRSData.RSMembers(memberIndex).TimeMembers(position).AbsoluteRank, 0, TriState.True, TriState.False, TriState.True))
                     ' An absolute rank above the member count means the member ranks outside this
                     ' set, so it is marked goldenrod.
-                    If mvarRSData.Members(memberIndex).TimeMembers(position).AbsoluteRank > mvarRSData.Members.Count Then
+                    If mvarRSData.RSMembers(memberIndex).TimeMembers(position).AbsoluteRank > mvarRSData.RSMembers.Count Then
                         SetCellStyle(index, column, goldenRodStyle)
                     Else
                         SetCellStyle(index, column, dataStyle)
                     End If
                     column += 1
-                    SetData(index, column, FormatNumber(mvarRSData.Members(memberIndex).TimeMembers(position).RelativeRank, 0, TriState.True, TriState.False, TriState.True))
-                    relativeRank = mvarRSData.Members(memberIndex).TimeMembers(position).RelativeRank
+                    SetData(index, column, FormatNumber(mvarRSData.RSMembers(memberIndex).TimeMembers(position).RelativeRank, 0, TriState.True, TriState.False, TriState.True))
+                    relativeRank = mvarRSData.RSMembers(memberIndex).TimeMembers(position).RelativeRank
                     ' Rank 1 is the top of the set and a rank equal to the member count is the
                     ' bottom. With a single member, rank 1 matches first and the cell is sky blue.
                     If relativeRank = 1 Then
                         SetCellStyle(index, column, skyBlueStyle)
-                    ElseIf relativeRank = mvarRSData.Members.Count Then
+                    ElseIf relativeRank = mvarRSData.RSMembers.Count Then
                         SetCellStyle(index, column, coralStyle)
                     Else
                         SetCellStyle(index, column, relativeStyle)
@@ -222,7 +222,7 @@ Partial Public Class AdomdRankTrendTable
                 SetCellStyle(index, firstCol + 3, dataStyle)
                 SetCellStyle(index, firstCol + 4, dataStyle)
                 SetCellStyle(index, firstCol + 5, dataStyle)
-                statMember = mvarRSData.Members(memberIndex)
+                statMember = mvarRSData.RSMembers(memberIndex)
                 If statMember IsNot Nothing Then
                     SetData(index, firstCol, FormatNumber(statMember.RelativeRank, 0, TriState.True, TriState.False, TriState.True))
                     SetData(index, firstCol + 1, FormatNumber(statMember.MaxRank, 0, TriState.True, TriState.False, TriState.True))
@@ -267,7 +267,7 @@ Partial Public Class AdomdRankTrendTable
             For index = Rows.Fixed To Rows.Count - 1
                 SetCellStyle(index, firstCol, rankGraphStyle)
                 SetCellStyle(index, firstCol + 1, dataGraphStyle)
-                graphMember = mvarRSData.Members(memberIndex)
+                graphMember = mvarRSData.RSMembers(memberIndex)
                 If graphMember.RSTimeMembers.Count > 0 Then
                     SetUserData(index, firstCol, graphMember)
                     SetUserData(index, firstCol + 1, graphMember)

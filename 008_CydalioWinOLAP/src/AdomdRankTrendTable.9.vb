@@ -28,7 +28,7 @@ Partial Public Class AdomdRankTrendTable
         If typeName = GetType(Hierarchy).Name Then
             Dim HierarchyElement As XmlElement = MyParentNode.ChildNodes.Item(0)("UniqueName")
             If HierarchyElement IsNot Nothing AndAlso Not String.IsNullOrEmpty(HierarchyElement.InnerText) Then
-                Dim MyHierarchy As Hierarchy = Me.Cube.FindHierarchy(HierarchyElement.InnerText)
+                Dim MyHierarchy As Hierarchy = Me.Cube.HierarchyFromUniqueName(HierarchyElement.InnerText)
                 If MyHierarchy IsNot Nothing Then
                     result = New CVMember(MyHierarchy)
                 End If
@@ -36,7 +36,7 @@ Partial Public Class AdomdRankTrendTable
         ElseIf typeName = GetType(Level).Name Then
             Dim LevelUniqueName As XmlElement = MyParentNode.ChildNodes.Item(0)("UniqueName")
             If LevelUniqueName IsNot Nothing AndAlso Not String.IsNullOrEmpty(LevelUniqueName.InnerText) Then
-                Dim CurrentLevel As Level = Me.Cube.FindLevel(LevelUniqueName.InnerText)
+                Dim CurrentLevel As Level = Me.Cube.LevelFromUniqueName(LevelUniqueName.InnerText)
                 If CurrentLevel IsNot Nothing Then
                     result = New CVMember(CurrentLevel)
                 End If
@@ -44,7 +44,7 @@ Partial Public Class AdomdRankTrendTable
         ElseIf typeName = GetType(Member).Name Then
             Dim MemberUniqueName As XmlElement = MyParentNode.ChildNodes.Item(0)("UniqueName")
             If MemberUniqueName IsNot Nothing AndAlso Not String.IsNullOrEmpty(MemberUniqueName.InnerText) Then
-                Dim MyMember As Member = Me.Cube.FindMember(MemberUniqueName.InnerText)
+                Dim MyMember As Member = Me.Cube.MemberFromUniqueName(MemberUniqueName.InnerText)
                 If MyMember IsNot Nothing Then
                     result = New CVMember(MyMember)
                 End If
@@ -54,11 +54,11 @@ Partial Public Class AdomdRankTrendTable
             Dim EndMember As Member = Nothing
             Dim StartUniqueName As XmlElement = MyParentNode.ChildNodes.Item(0)("StartUniqueName")
             If StartUniqueName IsNot Nothing AndAlso Not String.IsNullOrEmpty(StartUniqueName.InnerText) Then
-                StartMember = Me.Cube.FindMember(StartUniqueName.InnerText)
+                StartMember = Me.Cube.MemberFromUniqueName(StartUniqueName.InnerText)
             End If
             Dim EndUniqueName As XmlElement = MyParentNode.ChildNodes.Item(0)("EndUniqueName")
             If EndUniqueName IsNot Nothing AndAlso Not String.IsNullOrEmpty(EndUniqueName.InnerText) Then
-                EndMember = Me.Cube.FindMember(EndUniqueName.InnerText)
+                EndMember = Me.Cube.MemberFromUniqueName(EndUniqueName.InnerText)
             End If
             ' Both endpoints must resolve. If either is missing, no member is built.
             If StartMember IsNot Nothing AndAlso EndMember IsNot Nothing Then

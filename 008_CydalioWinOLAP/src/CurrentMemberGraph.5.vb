@@ -104,10 +104,10 @@ Partial Public Class CurrentMemberGraph
                                     End If
 
                                     If rsMbr IsNot Nothing Then
-                                        If rsMbr.TimeMembers.Count <= 0 Then Exit Sub
+                                        If rsMbr.RSTimeMembers.Count <= 0 Then Exit Sub
 
                                         'Find DataIndex
-                                        tm = rsMbr.TimeMembers(dataIndex)
+                                        tm = rsMbr.RSTimeMembers(dataIndex)
                                         ' The point's data index is used directly as the
                                         ' period index into TimeMembers.
                                         If tm Is Nothing Then Exit Sub

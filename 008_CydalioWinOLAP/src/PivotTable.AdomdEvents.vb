@@ -40,7 +40,7 @@ Partial Public Class AdomdPivotTable
                         ' instead. If that returns Nothing or an empty set, nothing is added. The
                         ' code falls through with pgObj still Nothing and exits without running a
                         ' query.
-                        If pchHier.IsParentChild Then
+                        If pchHier.IsParentChildHierarchy Then
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
                                 Me.ParserQuery.RowAxis.AddRange(pgSet)
@@ -141,7 +141,7 @@ Partial Public Class AdomdPivotTable
                 Select Case True
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)
                         pchHier = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Hierarchy)
-                        If pchHier.IsParentChild Then
+                        If pchHier.IsParentChildHierarchy Then
                             ' Passes Undefined for rows and columns; the point-of-view branch
                             ' passes Page instead.
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
@@ -189,7 +189,7 @@ Partial Public Class AdomdPivotTable
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.KPIMember)
                         ' A KPI has no hierarchy of its own, so it is tied to the cube's measures
                         ' hierarchy.
-                        pchDim = Me.Cube.MeasuresHierarchy
+                        pchDim = Me.Cube.MeasureHeirarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.KPIMember))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
@@ -318,7 +318,7 @@ Partial Public Class AdomdPivotTable
                 Select Case True
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)
                         pchHier = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Hierarchy)
-                        If pchHier.IsParentChild Then
+                        If pchHier.IsParentChildHierarchy Then
                             ' Passes Page so the member pick applies to the point-of-view axis.
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
@@ -366,7 +366,7 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.KPIMember)
-                        pchDim = Me.Cube.MeasuresHierarchy
+                        pchDim = Me.Cube.MeasureHeirarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.KPIMember))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
