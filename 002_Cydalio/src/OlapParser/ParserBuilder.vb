@@ -298,6 +298,15 @@ Public Class ParserBuilder
         End Get
     End Property
     ''' <summary>
+    ''' CStr(builder) gives the builder's MDX text (DefaultMdx); a builder that is Nothing gives an
+    ''' empty string.
+    ''' </summary>
+    Public Shared Narrowing Operator CType(ByVal MyBuilder As ParserBuilder) As String
+        If MyBuilder Is Nothing Then Return String.Empty
+        Return MyBuilder.DefaultMdx
+    End Operator
+
+    ''' <summary>
     ''' Column SelectMdx and a cube are both required. Without them the result is an empty string,
     ''' since no WITH text is gathered either. Rows follow after a comma, and NON EMPTY is added for
     ''' an axis only when it is not nullable.
