@@ -82,21 +82,21 @@ Namespace Win.OLAP
         End Sub
 
         ''' <summary>
-        ''' Settings are stored in OlapData so they stay with the report. A missing or null property
-        ''' reads as True. With no OlapData the getter falls through and returns False, the Boolean
+        ''' Settings are stored in PivotProperties so they stay with the report. A missing or null property
+        ''' reads as True. With no PivotProperties the getter falls through and returns False, the Boolean
         ''' default.
         ''' </summary>
         <Browsable(False)> Public Property ShowHeaders() As Boolean Implements IPivotTable.ShowHeaders
             Get
                 Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!ShowHeaders
+                If Me.PivotProperties IsNot Nothing Then
+                    p = Me.PivotProperties!ShowHeaders
                     Return If(p Is Nothing OrElse p.Value Is Nothing, True, CBool(p.Value))
                 End If
 
             End Get
             Set(ByVal MyValue As Boolean)
-                Me.OlapData.SetProperty("ShowHeaders", GetType(Boolean), MyValue)
+                Me.PivotProperties.SetProperty("ShowHeaders", GetType(Boolean), MyValue)
                 ' BeginUpdate and EndUpdate batch the layout change into one repaint.
                 Me.BeginUpdate()
                 Me.AdjustShowHide()
@@ -110,14 +110,14 @@ Namespace Win.OLAP
         <Browsable(False)> Public Property ShowFixedRows() As Boolean Implements IPivotTable.ShowFixedRows
             Get
                 Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!ShowFixedRows
+                If Me.PivotProperties IsNot Nothing Then
+                    p = Me.PivotProperties!ShowFixedRows
                     Return If(p Is Nothing OrElse p.Value Is Nothing, False, CBool(p.Value))
                 End If
 
             End Get
             Set(ByVal MyValue As Boolean)
-                Me.OlapData.SetProperty("ShowFixedRows", GetType(Boolean), MyValue)
+                Me.PivotProperties.SetProperty("ShowFixedRows", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Me.AdjustShowHide()
                 Me.EndUpdate()
@@ -127,14 +127,14 @@ Namespace Win.OLAP
         <Browsable(False)> Public Property ShowFixedColumns() As Boolean Implements IPivotTable.ShowFixedColumns
             Get
                 Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!ShowFixedColumns
+                If Me.PivotProperties IsNot Nothing Then
+                    p = Me.PivotProperties!ShowFixedColumns
                     Return If(p Is Nothing OrElse p.Value Is Nothing, False, CBool(p.Value))
                 End If
 
             End Get
             Set(ByVal MyValue As Boolean)
-                Me.OlapData.SetProperty("ShowFixedColumns", GetType(Boolean), MyValue)
+                Me.PivotProperties.SetProperty("ShowFixedColumns", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Me.AdjustShowHide()
                 Me.EndUpdate()
@@ -144,8 +144,8 @@ Namespace Win.OLAP
         <Browsable(False)> Public Property AllowMergingOnRows() As Boolean Implements IPivotTable.AllowMergingOnRows
             Get
                 Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!AllowMergingOnRows
+                If Me.PivotProperties IsNot Nothing Then
+                    p = Me.PivotProperties!AllowMergingOnRows
                     Return If(p Is Nothing OrElse p.Value Is Nothing, True, CBool(p.Value))
                 End If
 
@@ -155,7 +155,7 @@ Namespace Win.OLAP
                 ' to the first RowFieldCount columns. Any exception ends the loop without being
                 ' raised.
                 Dim i As Integer
-                Me.OlapData.SetProperty("AllowMergingOnRows", GetType(Boolean), MyValue)
+                Me.PivotProperties.SetProperty("AllowMergingOnRows", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Try
                     For i = 0 To Me.RowFieldCount - 1
@@ -170,8 +170,8 @@ Namespace Win.OLAP
         <Browsable(False)> Public Property AllowMergingOnColumns() As Boolean Implements IPivotTable.AllowMergingOnColumns
             Get
                 Dim p As PivotProperty
-                If Me.OlapData IsNot Nothing Then
-                    p = Me.OlapData!AllowMergingOnColumns
+                If Me.PivotProperties IsNot Nothing Then
+                    p = Me.PivotProperties!AllowMergingOnColumns
                     Return If(p Is Nothing OrElse p.Value Is Nothing, True, CBool(p.Value))
                 End If
 
@@ -179,7 +179,7 @@ Namespace Win.OLAP
             Set(ByVal MyValue As Boolean)
                 ' Same as for rows, applied to the first ColFieldCount rows.
                 Dim i As Integer
-                Me.OlapData.SetProperty("AllowMergingOnColumns", GetType(Boolean), MyValue)
+                Me.PivotProperties.SetProperty("AllowMergingOnColumns", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Try
                     For i = 0 To Me.ColFieldCount - 1

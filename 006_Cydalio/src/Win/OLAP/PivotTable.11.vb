@@ -146,9 +146,9 @@ Namespace Win.OLAP
 
         Case PivotTableEvents.ExecutionCompleted
           'first item of the history
-          If Me.PivotHistories.Count = 0 AndAlso Me.Query IsNot Nothing Then
+          If Me.PivotHistories.Count = 0 AndAlso Me.ParserBuilder IsNot Nothing Then
             Dim HistorySelected As New PivotHistory
-            HistorySelected.Query = Me.Query.Clone(False)
+            HistorySelected.Tag = Me.ParserBuilder.Clone(False)
             HistorySelected.DataSource = mvarDataSource
             Me.PivotHistories.Add(HistorySelected)
             ' The index is set to the new count, so it is the one-based position of the newest
@@ -159,20 +159,20 @@ Namespace Win.OLAP
         Case PivotTableEvents.LayoutChanged
           ' A layout change is recorded only after the first entry exists and only while history
           ' is on.
-          If Me.PivotHistories.Count > 0 AndAlso Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
+          If Me.PivotHistories.Count > 0 AndAlso Me.IsHistoryOn AndAlso Me.ParserBuilder IsNot Nothing Then
             Me.TrimHistory()
             Dim HistorySelected As New PivotHistory
-            HistorySelected.Query = Me.Query.Clone(False)
+            HistorySelected.Tag = Me.ParserBuilder.Clone(False)
             HistorySelected.DataSource = mvarDataSource
             Me.PivotHistories.Add(HistorySelected)
             mvarCurrentHistoryIndex = Me.PivotHistories.Count
           End If
 
         Case PivotTableEvents.ResumeHistory
-          If Me.IsHistoryOn AndAlso Me.Query IsNot Nothing Then
+          If Me.IsHistoryOn AndAlso Me.ParserBuilder IsNot Nothing Then
             Me.TrimHistory()
             Dim HistorySelected As New PivotHistory
-            HistorySelected.Query = Me.Query.Clone(False)
+            HistorySelected.Tag = Me.ParserBuilder.Clone(False)
             HistorySelected.DataSource = mvarDataSource
             Me.PivotHistories.Add(HistorySelected)
             mvarCurrentHistoryIndex = Me.PivotHistories.Count

@@ -99,7 +99,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("FixedRowHeaderStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedRowHeaderStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -113,7 +113,7 @@ Namespace Win.OLAP
                 ' it is saved, it is restored from its own string, so later changes to the stored
                 ' FixedRowHeaderStyle no longer reach it.
                 oCellStyle.MergeWith(Me.Styles.Add("FixedRowHeaderStyle"))
-                Me.PivotStyles.SetItem("FixedRowHeaderStyleParent", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleParent", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedRowHeaderStyleParent")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -135,7 +135,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("FixedRowHeaderStyleLine", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleLine", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedRowHeaderStyleLine")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -155,7 +155,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("FixedColumnHeaderStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedColumnHeaderStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -168,7 +168,7 @@ Namespace Win.OLAP
                 ' As with the row headers, the column parent starts as a copy of
                 ' FixedColumnHeaderStyle and then lives on its own saved string.
                 oCellStyle.MergeWith(Me.Styles.Add("FixedColumnHeaderStyle"))
-                Me.PivotStyles.SetItem("FixedColumnHeaderStyleParent", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleParent", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedColumnHeaderStyleParent")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -187,7 +187,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("FixedColumnHeaderStyleLine", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleLine", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("FixedColumnHeaderStyleLine")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -207,7 +207,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("DataStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -220,7 +220,7 @@ Namespace Win.OLAP
                 ' Both parent data styles start as plain copies of DataStyle. Any difference
                 ' between them comes only from what is later stored in PivotStyles.
                 oCellStyle.MergeWith(Me.Styles.Add("DataStyle"))
-                Me.PivotStyles.SetItem("DataStyleParentRow", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataStyleParentRow", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataStyleParentRow")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -231,7 +231,7 @@ Namespace Win.OLAP
             If oStyle Is Nothing OrElse oStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(oStyle.Value)) Then
                 oCellStyle = Me.Styles.Add("DataStyleParentColumn")
                 oCellStyle.MergeWith(Me.Styles.Add("DataStyle"))
-                Me.PivotStyles.SetItem("DataStyleParentColumn", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataStyleParentColumn", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataStyleParentColumn")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -245,7 +245,7 @@ Namespace Win.OLAP
                 oCellStyle = Me.Styles.Add("DataStyleKPI")
                 oCellStyle.MergeWith(Me.Styles.Add("DataStyle"))
                 oCellStyle.ImageAlign = ImageAlignEnum.CenterCenter
-                Me.PivotStyles.SetItem("DataStyleKPI", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataStyleKPI", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataStyleKPI")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -259,7 +259,7 @@ Namespace Win.OLAP
                 oCellStyle = Me.Styles.Add("DataStyleCellNote")
                 oCellStyle.MergeWith(Me.Styles.Add("DataStyle"))
                 oCellStyle.ImageAlign = ImageAlignEnum.CenterCenter
-                Me.PivotStyles.SetItem("DataStyleCellNote", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataStyleCellNote", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataStyleCellNote")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -279,7 +279,7 @@ Namespace Win.OLAP
                 oCellStyle.Border.Direction = BorderDirEnum.Horizontal
                 oCellStyle.Border.Style = BorderStyleEnum.Flat
                 oCellStyle.Border.Width = 1
-                Me.PivotStyles.SetItem("DataSumStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataSumStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataSumStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -376,7 +376,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(0, 176, 80)
                 oCellStyle.ForeColor = Color.White
-                Me.PivotStyles.SetItem("SegmentStyleA", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleA", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleA")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -389,7 +389,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(247, 150, 70)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleB", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleB", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleB")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -402,7 +402,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(213, 213, 255)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleC", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleC", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleC")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -415,7 +415,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(183, 222, 232)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleD", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleD", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleD")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -428,7 +428,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(235, 241, 222)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleE", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleE", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleE")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -441,7 +441,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = Color.Purple
                 oCellStyle.ForeColor = Color.White
-                Me.PivotStyles.SetItem("SegmentStyleF", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleF", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleF")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -454,7 +454,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = Color.Navy
                 oCellStyle.ForeColor = Color.White
-                Me.PivotStyles.SetItem("SegmentStyleG", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleG", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleG")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -467,7 +467,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(255, 255, 159)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleH", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleH", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleH")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -480,7 +480,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(255, 255, 159)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleI", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleI", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleI")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -493,7 +493,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = System.Drawing.Color.FromArgb(255, 255, 159)
                 oCellStyle.ForeColor = Color.Black
-                Me.PivotStyles.SetItem("SegmentStyleJ", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("SegmentStyleJ", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("SegmentStyleJ")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -508,7 +508,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = Color.DarkGreen
                 oCellStyle.ForeColor = Color.White
-                Me.PivotStyles.SetItem("DataMaxStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataMaxStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataMaxStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))
@@ -521,7 +521,7 @@ Namespace Win.OLAP
                 oCellStyle.MergeWith(Me.Styles("DataStyle"))
                 oCellStyle.BackColor = Color.DarkRed
                 oCellStyle.ForeColor = Color.White
-                Me.PivotStyles.SetItem("DataMinStyle", GetType(String), oCellStyle.BuildString())
+                Me.PivotStyles.SetProperty("DataMinStyle", GetType(String), oCellStyle.BuildString())
             Else
                 oCellStyle = Me.Styles.Add("DataMinStyle")
                 oCellStyle.ParseString(CStr(oStyle.Value))

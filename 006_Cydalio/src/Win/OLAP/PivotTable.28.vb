@@ -30,46 +30,46 @@ Namespace Win.OLAP
         Protected Overridable Sub ResetInsertProperties()
 
             ' With no property collection there is nothing to reset, so no flag is written.
-            If Me.Properties Is Nothing Then
+            If Me.PivotProperties Is Nothing Then
                 Return
             End If
 
             ' An empty collection also leaves every flag as it is.
-            If Me.Properties.Count <= 0 Then
+            If Me.PivotProperties.Count <= 0 Then
                 Return
             End If
             ' Later entries win. If the list holds both InsertSumTop and InsertSumBottom,
             ' whichever comes last ends up True and the other False.
-            For Each prop As PivotProperty In Me.Properties
+            For Each prop As PivotProperty In Me.PivotProperties
                 Dim propName As String = prop.Name
                 ' Each listed flag is forced on whatever its stored value was. Names outside these
                 ' eight are passed over.
                 If propName = "InsertSumTop" Then
-                    ' This writes through PropertyController, not the property setters, so
+                    ' This writes through PivotProperties, not the property setters, so
                     ' OnInsertPropertyChanged is not raised during the reset.
-                    Me.PropertyController.SetPropertyByName("InsertSumTop", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertSumBottom", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertSumTop", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertSumBottom", GetType(Boolean), False)
                 ElseIf propName = "InsertSumBottom" Then
-                    Me.PropertyController.SetPropertyByName("InsertSumBottom", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertSumTop", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertSumBottom", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertSumTop", GetType(Boolean), False)
                 ElseIf propName = "InsertAverageTop" Then
-                    Me.PropertyController.SetPropertyByName("InsertAverageTop", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertAverageBottom", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertAverageTop", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertAverageBottom", GetType(Boolean), False)
                 ElseIf propName = "InsertAverageBottom" Then
-                    Me.PropertyController.SetPropertyByName("InsertAverageBottom", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertAverageTop", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertAverageBottom", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertAverageTop", GetType(Boolean), False)
                 ElseIf propName = "InsertSumLeft" Then
-                    Me.PropertyController.SetPropertyByName("InsertSumLeft", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertSumRight", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertSumLeft", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertSumRight", GetType(Boolean), False)
                 ElseIf propName = "InsertSumRight" Then
-                    Me.PropertyController.SetPropertyByName("InsertSumRight", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertSumLeft", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertSumRight", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertSumLeft", GetType(Boolean), False)
                 ElseIf propName = "InsertAverageLeft" Then
-                    Me.PropertyController.SetPropertyByName("InsertAverageLeft", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertAverageRight", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertAverageLeft", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertAverageRight", GetType(Boolean), False)
                 ElseIf propName = "InsertAverageRight" Then
-                    Me.PropertyController.SetPropertyByName("InsertAverageRight", GetType(Boolean), True)
-                    Me.PropertyController.SetPropertyByName("InsertAverageLeft", GetType(Boolean), False)
+                    Me.PivotProperties.SetProperty("InsertAverageRight", GetType(Boolean), True)
+                    Me.PivotProperties.SetProperty("InsertAverageLeft", GetType(Boolean), False)
                 End If
             Next
 
@@ -85,7 +85,7 @@ Namespace Win.OLAP
         Public Property InsertSumTop() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertSumTop")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertSumTop")
                 ' A missing property or a Nothing value reads as False, so an unset flag means no
                 ' total row.
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
@@ -102,10 +102,10 @@ Namespace Win.OLAP
 
                 ' The flag is stored before its opposite is cleared. A True value never leaves top
                 ' and bottom both on.
-                Me.PropertyController.SetPropertyByName("InsertSumTop", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("InsertSumTop", GetType(Boolean), value)
                 ' Only True clears the opposite. Setting False leaves InsertSumBottom untouched,
                 ' so both flags may end up off.
-                If (value) Then Me.PropertyController.SetPropertyByName("InsertSumBottom", GetType(Boolean), False)
+                If (value) Then Me.PivotProperties.SetProperty("InsertSumBottom", GetType(Boolean), False)
                 ' Listeners are told of the change only after both flags are written, so they see
                 ' the final pair. The call is made even when the value did not change.
                 Me.OnInsertPropertyChanged(True)
@@ -124,7 +124,7 @@ Namespace Win.OLAP
         Public Property InsertSumBottom() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertSumBottom")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertSumBottom")
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
                     Return CBool(fLevel.Value)
 
@@ -137,8 +137,8 @@ Namespace Win.OLAP
 
                 ' Mirror of InsertSumTop: storing True here clears InsertSumTop before the change
                 ' is announced.
-                Me.PropertyController.SetPropertyByName("InsertSumBottom", GetType(Boolean), value)
-                If (value) Then Me.PropertyController.SetPropertyByName("InsertSumTop", GetType(Boolean), False)
+                Me.PivotProperties.SetProperty("InsertSumBottom", GetType(Boolean), value)
+                If (value) Then Me.PivotProperties.SetProperty("InsertSumTop", GetType(Boolean), False)
                 Me.OnInsertPropertyChanged(True)
 
             End Set
@@ -155,7 +155,7 @@ Namespace Win.OLAP
         Public Property InsertSumLeft() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertSumLeft")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertSumLeft")
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
                     Return CBool(fLevel.Value)
 
@@ -167,7 +167,7 @@ Namespace Win.OLAP
             Set(ByVal value As Boolean)
 
                 ' Only this flag is written. InsertSumRight keeps its value whatever is set here.
-                Me.PropertyController.SetPropertyByName("InsertSumLeft", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("InsertSumLeft", GetType(Boolean), value)
                 Me.OnInsertPropertyChanged(True)
 
             End Set
@@ -184,7 +184,7 @@ Namespace Win.OLAP
         Public Property InsertSumRight() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertSumRight")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertSumRight")
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
                     Return CBool(fLevel.Value)
 
@@ -197,7 +197,7 @@ Namespace Win.OLAP
             Set(ByVal value As Boolean)
 
                 ' Only this flag is written. InsertSumLeft keeps its value whatever is set here.
-                Me.PropertyController.SetPropertyByName("InsertSumRight", GetType(Boolean), value)
+                Me.PivotProperties.SetProperty("InsertSumRight", GetType(Boolean), value)
                 Me.OnInsertPropertyChanged(True)
 
             End Set
@@ -214,7 +214,7 @@ Namespace Win.OLAP
         Public Property InsertAverageTop() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertAverageTop")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertAverageTop")
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
                     Return CBool(fLevel.Value)
 
@@ -228,8 +228,8 @@ Namespace Win.OLAP
 
                 ' Same rule as the sum rows: True clears InsertAverageBottom first, then the
                 ' change is announced.
-                Me.PropertyController.SetPropertyByName("InsertAverageTop", GetType(Boolean), value)
-                If (value) Then Me.PropertyController.SetPropertyByName("InsertAverageBottom", GetType(Boolean), False)
+                Me.PivotProperties.SetProperty("InsertAverageTop", GetType(Boolean), value)
+                If (value) Then Me.PivotProperties.SetProperty("InsertAverageBottom", GetType(Boolean), False)
                 Me.OnInsertPropertyChanged(True)
 
             End Set
@@ -246,7 +246,7 @@ Namespace Win.OLAP
         Public Property InsertAverageBottom() As Boolean
 
             Get
-                Dim fLevel As PivotProperty = Me.PropertyController.GetPropertyByName("InsertAverageBottom")
+                Dim fLevel As PivotProperty = Me.PivotProperties("InsertAverageBottom")
                 If (fLevel IsNot Nothing AndAlso fLevel.Value IsNot Nothing) Then
                     Return CBool(fLevel.Value)
 
@@ -260,8 +260,8 @@ Namespace Win.OLAP
 
                 ' True clears InsertAverageTop before the change is announced. False leaves it as
                 ' it is.
-                Me.PropertyController.SetPropertyByName("InsertAverageBottom", GetType(Boolean), value)
-                If (value) Then Me.PropertyController.SetPropertyByName("InsertAverageTop", GetType(Boolean), False)
+                Me.PivotProperties.SetProperty("InsertAverageBottom", GetType(Boolean), value)
+                If (value) Then Me.PivotProperties.SetProperty("InsertAverageTop", GetType(Boolean), False)
                 Me.OnInsertPropertyChanged(True)
 
             End Set

@@ -26,7 +26,7 @@ Partial Public MustInherit Class PivotTable
             Dim res As Boolean
             ' DirectCast lets Nothing through, which the check below handles, but a stored object
             ' of another type throws InvalidCastException.
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageLeft"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageLeft"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CBool(Prop.Value())
             Else
@@ -37,12 +37,12 @@ Partial Public MustInherit Class PivotTable
         Set(ByVal value As Boolean)
             ' Store this side before clearing the other, so that the last side set to True is the
             ' one that stays on.
-            SetProperty("InsertAverageLeft", GetType(Boolean), value)
+            PivotProperties.SetProperty("InsertAverageLeft", GetType(Boolean), value)
             If value Then
                 ' Only one average side may be on at a time. Setting this side True clears Right
                 ' through SetProperty, not through its setter, so only one refresh runs. Setting
                 ' it False leaves Right as it is, so both sides can be off.
-                SetProperty("InsertAverageRight", GetType(Boolean), False)
+                PivotProperties.SetProperty("InsertAverageRight", GetType(Boolean), False)
             End If
             ' Runs on every set, even when the value is the same, so the inserted totals are
             ' rebuilt each time.
@@ -56,7 +56,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageRight() As Boolean
         Get
             Dim res As Boolean
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageRight"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageRight"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CBool(Prop.Value())
             Else
@@ -67,11 +67,11 @@ Partial Public MustInherit Class PivotTable
         Set(ByVal value As Boolean)
             ' Store this side before clearing the other, so that the last side set to True is the
             ' one that stays on.
-            SetProperty("InsertAverageRight", GetType(Boolean), value)
+            PivotProperties.SetProperty("InsertAverageRight", GetType(Boolean), value)
             If value Then
                 ' Clears Left directly, not through its setter, which avoids a second refresh and
                 ' a second clear. False leaves Left as it is.
-                SetProperty("InsertAverageLeft", GetType(Boolean), False)
+                PivotProperties.SetProperty("InsertAverageLeft", GetType(Boolean), False)
             End If
             OnInsertPropertyChanged(True)
         End Set
@@ -84,7 +84,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumTopSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumTopSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumTopSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -95,7 +95,7 @@ Partial Public MustInherit Class PivotTable
         Set(ByVal value As String)
             ' The value is stored as given, and a later read turns a stored Nothing into
             ' String.Empty.
-            SetProperty("InsertSumTopSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertSumTopSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -103,7 +103,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumBottomSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumBottomSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumBottomSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -112,7 +112,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertSumBottomSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertSumBottomSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -120,7 +120,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumLeftSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumLeftSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumLeftSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -129,7 +129,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertSumLeftSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertSumLeftSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -137,7 +137,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertSumRightSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertSumRightSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertSumRightSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -146,7 +146,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertSumRightSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertSumRightSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -158,7 +158,7 @@ Partial Public MustInherit Class PivotTable
    Public Property InsertAverageTopSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageTopSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageTopSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -167,7 +167,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertAverageTopSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertAverageTopSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -175,7 +175,7 @@ Partial Public MustInherit Class PivotTable
    Public Property InsertAverageBottomSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageBottomSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageBottomSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -184,7 +184,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertAverageBottomSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertAverageBottomSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -192,7 +192,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageLeftSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageLeftSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageLeftSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -201,7 +201,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertAverageLeftSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertAverageLeftSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property
@@ -209,7 +209,7 @@ Partial Public MustInherit Class PivotTable
     Public Property InsertAverageRightSelected() As String
         Get
             Dim res As String
-            Dim Prop As PivotProperty = DirectCast(GetProperty("InsertAverageRightSelected"), PivotProperty)
+            Dim Prop As PivotProperty = DirectCast(PivotProperties("InsertAverageRightSelected"), PivotProperty)
             If (Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing) Then
                 res = CStr(Prop.Value())
             Else
@@ -218,7 +218,7 @@ Partial Public MustInherit Class PivotTable
             Return res
         End Get
         Set(ByVal value As String)
-            SetProperty("InsertAverageRightSelected", GetType(String), value)
+            PivotProperties.SetProperty("InsertAverageRightSelected", GetType(String), value)
             OnInsertPropertyChanged(True)
         End Set
     End Property

@@ -71,7 +71,7 @@ Partial Public MustInherit Class PivotTable
 
                 ' Exit without storing anything when no parser axis is loaded. Otherwise the saved
                 ' setting would not match the query.
-                blnContinue = .ParserProperties IsNot Nothing AndAlso .ParserProperties.Rows IsNot Nothing
+                blnContinue = .ParserBuilder IsNot Nothing AndAlso .ParserBuilder.RowParser IsNot Nothing
 
                 If blnContinue = False Then
                     Exit Property
@@ -79,9 +79,9 @@ Partial Public MustInherit Class PivotTable
 
                 ' The value passed in is not used here. The new state is read from the axis flag
                 ' after the change, so the saved setting always matches what the parser will use.
-                .ParserProperties.Rows.ShowDistinctMembers = Not .ParserProperties.Rows.ShowDistinctMembers
+                .ParserBuilder.RowParser.EnableDistinctMembers = Not .ParserBuilder.RowParser.EnableDistinctMembers
 
-                .PivotProperties.SetProperty("ShowDistinctMembersInRows", GetType(Boolean), .ParserProperties.Rows.ShowDistinctMembers)
+                .PivotProperties.SetProperty("ShowDistinctMembersInRows", GetType(Boolean), .ParserBuilder.RowParser.EnableDistinctMembers)
 
                 ' The MDX text comes from converting the builder to a string. An empty result
                 ' means there is no query to run, so the changed setting is kept but nothing
@@ -134,7 +134,7 @@ Partial Public MustInherit Class PivotTable
             With Me
 
                 ' Exit without storing anything when the column axis is not loaded.
-                blnContinue = .ParserProperties IsNot Nothing AndAlso .ParserProperties.Columns IsNot Nothing
+                blnContinue = .ParserBuilder IsNot Nothing AndAlso .ParserBuilder.ColumnParser IsNot Nothing
 
                 If blnContinue = False Then
                     Exit Property
@@ -142,9 +142,9 @@ Partial Public MustInherit Class PivotTable
 
                 ' The new state is taken from the column flag after the change and saved, so the
                 ' pivot and the parser agree.
-                .ParserProperties.Columns.ShowDistinctMembers = Not .ParserProperties.Columns.ShowDistinctMembers
+                .ParserBuilder.ColumnParser.EnableDistinctMembers = Not .ParserBuilder.ColumnParser.EnableDistinctMembers
 
-                .PivotProperties.SetProperty("ShowDistinctMembersInColumns", GetType(Boolean), .ParserProperties.Columns.ShowDistinctMembers)
+                .PivotProperties.SetProperty("ShowDistinctMembersInColumns", GetType(Boolean), .ParserBuilder.ColumnParser.EnableDistinctMembers)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -229,19 +229,19 @@ Partial Public MustInherit Class PivotTable
 
             With Me
 
-                blnContinue = .ParserProperties IsNot Nothing AndAlso .ParserProperties.Rows IsNot Nothing
+                blnContinue = .ParserBuilder IsNot Nothing AndAlso .ParserBuilder.RowParser IsNot Nothing
 
                 If blnContinue = False Then
                     Exit Property
                 End If
 
-                .ParserProperties.Rows.UseGenerate = Not .ParserProperties.Rows.UseGenerate
+                .ParserBuilder.RowParser.UseGenerateFunction = Not .ParserBuilder.RowParser.UseGenerateFunction
 
-                .PivotProperties.SetProperty("UseGenerateInRows", GetType(Boolean), .ParserProperties.Rows.UseGenerate)
+                .PivotProperties.SetProperty("UseGenerateInRows", GetType(Boolean), .ParserBuilder.RowParser.UseGenerateFunction)
 
                 ' Reset runs after the flag changes and before the query text is read, so the row
                 ' axis is rebuilt in the new mode before the MDX is built.
-                .ParserProperties.Rows.Reset(PivotAxisIndex.Rows, False)
+                .ParserBuilder.RowParser.Reset(PivotAxisIndex.Rows, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -287,18 +287,18 @@ Partial Public MustInherit Class PivotTable
 
             With Me
 
-                blnContinue = .ParserProperties IsNot Nothing AndAlso .ParserProperties.Columns IsNot Nothing
+                blnContinue = .ParserBuilder IsNot Nothing AndAlso .ParserBuilder.ColumnParser IsNot Nothing
 
                 If blnContinue = False Then
                     Exit Property
                 End If
 
-                .ParserProperties.Columns.UseGenerate = Not .ParserProperties.Columns.UseGenerate
+                .ParserBuilder.ColumnParser.UseGenerateFunction = Not .ParserBuilder.ColumnParser.UseGenerateFunction
 
-                .PivotProperties.SetProperty("UseGenerateInColumns", GetType(Boolean), .ParserProperties.Columns.UseGenerate)
+                .PivotProperties.SetProperty("UseGenerateInColumns", GetType(Boolean), .ParserBuilder.ColumnParser.UseGenerateFunction)
 
                 ' Same order as the row version: flag, saved setting, axis reset, then MDX.
-                .ParserProperties.Columns.Reset(PivotAxisIndex.Columns, False)
+                .ParserBuilder.ColumnParser.Reset(PivotAxisIndex.Columns, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -347,19 +347,19 @@ Partial Public MustInherit Class PivotTable
 
             With Me
 
-                blnContinue = .ParserProperties IsNot Nothing AndAlso .ParserProperties.Rows IsNot Nothing
+                blnContinue = .ParserBuilder IsNot Nothing AndAlso .ParserBuilder.RowParser IsNot Nothing
 
                 If blnContinue = False Then
                     Exit Property
                 End If
 
-                .ParserProperties.Rows.UseCrossProduct = Not .ParserProperties.Rows.UseCrossProduct
+                .ParserBuilder.RowParser.UseCrossProduct = Not .ParserBuilder.RowParser.UseCrossProduct
 
-                .PivotProperties.SetProperty("UseCrossProductInRows", GetType(Boolean), .ParserProperties.Rows.UseCrossProduct)
+                .PivotProperties.SetProperty("UseCrossProductInRows", GetType(Boolean), .ParserBuilder.RowParser.UseCrossProduct)
 
                 ' Reset after the flag changes, so the rebuilt MDX reflects the new cross product
                 ' mode.
-                .ParserProperties.Rows.Reset(PivotAxisIndex.Rows, False)
+                .ParserBuilder.RowParser.Reset(PivotAxisIndex.Rows, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 

@@ -182,7 +182,7 @@ Partial   Public MustInherit Class PivotTable
                 mvarHistoryOn = True
                 Exit Sub
             End If
-            If IsNothing(MyFirstHistory.ParserBuilder) Then
+            If IsNothing(MyFirstHistory.Tag) Then
                 mvarHistoryOn = True
                 Exit Sub
             End If
@@ -196,7 +196,7 @@ Partial   Public MustInherit Class PivotTable
             ' Comparing with True keeps this branch only when the stored builder's runtime type is
             ' exactly ParserBuilder. A derived type takes the Else path and leaves everything
             ' unchanged.
-            If IsPivot = (MyFirstHistory.ParserBuilder.GetType Is GetType(ParserBuilder)) Then
+            If IsPivot = (MyFirstHistory.Tag.GetType Is GetType(ParserBuilder)) Then
                 If Not (MyFirstHistory.DataSource Is Nothing) Then
 
                     mvarDataSource = MyFirstHistory.DataSource
@@ -213,7 +213,7 @@ Partial   Public MustInherit Class PivotTable
 
                 Dim MyParserBuilder As ParserBuilder
 
-                MyParserBuilder = MyFirstHistory.ParserBuilder
+                MyParserBuilder = MyFirstHistory.Tag
 
 
                 mvarParserBuilder = MyParserBuilder.Clone(True)
@@ -265,7 +265,7 @@ Partial   Public MustInherit Class PivotTable
                 mvarHistoryOn = True
                 Exit Sub
             End If
-            If IsNothing(MyHistory.ParserBuilder) Then
+            If IsNothing(MyHistory.Tag) Then
                 mvarHistoryOn = True
                 Exit Sub
             End If
@@ -273,7 +273,7 @@ Partial   Public MustInherit Class PivotTable
 
             Dim IsPivot As Boolean = True
 
-            If IsPivot = (MyHistory.ParserBuilder.GetType Is GetType(ParserBuilder)) Then
+            If IsPivot = (MyHistory.Tag.GetType Is GetType(ParserBuilder)) Then
 
 
                 If Not (MyHistory.DataSource Is Nothing) Then
@@ -291,7 +291,7 @@ Partial   Public MustInherit Class PivotTable
 
 
                 Dim MyParserBuilder As ParserBuilder
-                MyParserBuilder = MyHistory.ParserBuilder
+                MyParserBuilder = MyHistory.Tag
 
                 mvarParserBuilder = MyParserBuilder.Clone(True)
                 Dim str As String

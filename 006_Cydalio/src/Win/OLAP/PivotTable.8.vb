@@ -14,14 +14,14 @@ Partial Public MustInherit Class PivotTable
         Dim wToExecute As Boolean
 
         ' With fewer than two entries there is nothing to move to.
-        wNoNext = History.Count <= 1
+        wNoNext = PivotHistories.Count <= 1
         If wNoNext Then Exit Sub
         ' Cleared while a stored query is replayed. Only the early exits and the unsupported-type
         ' branch set it back to True. After a replay, or after an exception caught below, it stays
         ' False.
         mvarHistoryOn = False
         Try
-            Dim wHistory As Cydalio.Olap.Data.PivotHistory = History.Item(mvarCurrentHistoryIndex)
+            Dim wHistory As Cydalio.Olap.Data.PivotHistory = PivotHistories.Item(mvarCurrentHistoryIndex)
 
             wNoNext = wHistory Is Nothing
             If wNoNext Then
@@ -29,7 +29,7 @@ Partial Public MustInherit Class PivotTable
                 Exit Sub
             End If
 
-            wNoNext = wHistory.ParserBuilder Is Nothing
+            wNoNext = wHistory.Tag Is Nothing
             If wNoNext Then
                 mvarHistoryOn = True
                 Exit Sub
@@ -41,10 +41,10 @@ Partial Public MustInherit Class PivotTable
 
             Select Case True
                 ' Only an exact ParserBuilder type is replayed. Subclasses go to Case Else.
-                Case wHistory.ParserBuilder.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
-                    wToExecute = Not wHistory.OriginalDataSource Is Nothing
+                Case wHistory.Tag.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
+                    wToExecute = Not wHistory.DataSource Is Nothing
                     If wToExecute Then
-                        mvarDataSource = CType(wHistory.OriginalDataSource, Cydalio.Solutions.DataSource)
+                        mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
                             mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
@@ -54,7 +54,7 @@ Partial Public MustInherit Class PivotTable
                             mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
                         End If
                     End If
-                    wParser = CType(wHistory.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
+                    wParser = CType(wHistory.Tag, Cydalio.OlapParser.ParserBuilder)
                     mvarParserBuilder = wParser.Clone(True)
                     wMdX = mvarParserBuilder.MDXStr
                     wToExecute = Not String.IsNullOrEmpty(wMdX)
@@ -74,12 +74,12 @@ Partial Public MustInherit Class PivotTable
         Dim wMdX As String
         Dim wToExecute As Boolean
 
-        wNoBack = History.Count <= 1
+        wNoBack = PivotHistories.Count <= 1
         If wNoBack Then Exit Sub
         mvarHistoryOn = False
         Try
             ' This always goes to the newest entry, whatever the current position is.
-            Dim wHistory As Cydalio.Olap.Data.PivotHistory = History.Item(History.Count - 1)
+            Dim wHistory As Cydalio.Olap.Data.PivotHistory = PivotHistories.Item(PivotHistories.Count - 1)
 
             wNoBack = wHistory Is Nothing
             If wNoBack Then
@@ -87,7 +87,7 @@ Partial Public MustInherit Class PivotTable
                 Exit Sub
             End If
 
-            wNoBack = wHistory.ParserBuilder Is Nothing
+            wNoBack = wHistory.Tag Is Nothing
             If wNoBack Then
                 mvarHistoryOn = True
                 Exit Sub
@@ -96,10 +96,10 @@ Partial Public MustInherit Class PivotTable
             mvarCurrentHistoryIndex = wHistory.Index
 
             Select Case True
-                Case wHistory.ParserBuilder.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
-                    wToExecute = Not wHistory.OriginalDataSource Is Nothing
+                Case wHistory.Tag.GetType Is GetType(Cydalio.OlapParser.ParserBuilder)
+                    wToExecute = Not wHistory.DataSource Is Nothing
                     If wToExecute Then
-                        mvarDataSource = CType(wHistory.OriginalDataSource, Cydalio.Solutions.DataSource)
+                        mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
                             mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
@@ -107,7 +107,7 @@ Partial Public MustInherit Class PivotTable
                             mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
                         End If
                     End If
-                    wParser = CType(wHistory.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
+                    wParser = CType(wHistory.Tag, Cydalio.OlapParser.ParserBuilder)
                     mvarParserBuilder = wParser.Clone(True)
                     wMdX = mvarParserBuilder.MDXStr
                     wToExecute = Not String.IsNullOrEmpty(wMdX)
@@ -128,16 +128,16 @@ Partial Public MustInherit Class PivotTable
         Dim wProceed As Boolean
 
         ' Skipped when there is at most one entry, so a lone entry is never removed.
-        wProceed = mvarCurrentHistoryIndex < History.Count AndAlso History.Count > 1
+        wProceed = mvarCurrentHistoryIndex < PivotHistories.Count AndAlso PivotHistories.Count > 1
         If Not wProceed Then Exit Sub
 
         wArr = New ArrayList
-        [wEnd] = History.Count - 1
+        [wEnd] = PivotHistories.Count - 1
         ' Entries from the current index to the end are removed, the current one included. With
         ' Count 5 and index 2, items 2, 3 and 4 go and two remain. They are gathered first because
         ' removing while indexing would shift later positions.
         For wIndex = mvarCurrentHistoryIndex To [wEnd]
-            wArr.Add(History.Item(wIndex))
+            wArr.Add(PivotHistories.Item(wIndex))
         Next
 
         wProceed = wArr.Count > 0
