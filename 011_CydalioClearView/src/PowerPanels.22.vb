@@ -83,7 +83,7 @@ Partial Public Class PowerPanels
                         Dim MyPivotGraphSetting As New PivotGraphSetting(SubMyNode)
                         ' A preset without a Name is dropped, because presets are looked up by
                         ' name.
-                        If String.IsNullOrEmpty(MyPivotGraphSetting.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting.ItemName) = False Then
                             ' The collection is created only when the first named preset is
                             ' found, so a Nothing cache means no preset has loaded yet.
                             If mvarPivotGraphSettings Is Nothing Then
@@ -104,7 +104,7 @@ Partial Public Class PowerPanels
                     Dim SubMyNode2 As XmlNode = HelpfulNode2.SelectSingleNode(GetType(PivotGraphSetting).ToString)
                     If SubMyNode2 IsNot Nothing Then
                         Dim MyPivotGraphSetting2 As New PivotGraphSetting(SubMyNode2)
-                        If String.IsNullOrEmpty(MyPivotGraphSetting2.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting2.ItemName) = False Then
                             If mvarPivotGraphSettings Is Nothing Then
                                 mvarPivotGraphSettings = New PivotGraphSettings
                             End If
@@ -121,7 +121,7 @@ Partial Public Class PowerPanels
                     Dim SubMyNode3 As XmlNode = HelpfulNode3.SelectSingleNode(GetType(PivotGraphSetting).ToString)
                     If SubMyNode3 IsNot Nothing Then
                         Dim MyPivotGraphSetting3 As New PivotGraphSetting(SubMyNode3)
-                        If String.IsNullOrEmpty(MyPivotGraphSetting3.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting3.ItemName) = False Then
                             If mvarPivotGraphSettings Is Nothing Then
                                 mvarPivotGraphSettings = New PivotGraphSettings
                             End If
@@ -138,7 +138,7 @@ Partial Public Class PowerPanels
                     Dim SubMyNode4 As XmlNode = HelpfulNode4.SelectSingleNode(GetType(PivotGraphSetting).ToString)
                     If SubMyNode4 IsNot Nothing Then
                         Dim MyPivotGraphSetting4 As New PivotGraphSetting(SubMyNode4)
-                        If String.IsNullOrEmpty(MyPivotGraphSetting4.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting4.ItemName) = False Then
                             If mvarPivotGraphSettings Is Nothing Then
                                 mvarPivotGraphSettings = New PivotGraphSettings
                             End If
@@ -155,7 +155,7 @@ Partial Public Class PowerPanels
                     Dim SubMyNode5 As XmlNode = HelpfulNode5.SelectSingleNode(GetType(PivotGraphSetting).ToString)
                     If SubMyNode5 IsNot Nothing Then
                         Dim MyPivotGraphSetting5 As New PivotGraphSetting(SubMyNode5)
-                        If String.IsNullOrEmpty(MyPivotGraphSetting5.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting5.ItemName) = False Then
                             If mvarPivotGraphSettings Is Nothing Then
                                 mvarPivotGraphSettings = New PivotGraphSettings
                             End If
@@ -172,7 +172,7 @@ Partial Public Class PowerPanels
                     Dim SubMyNode6 As XmlNode = HelpfulNode6.SelectSingleNode(GetType(PivotGraphSetting).ToString)
                     If SubMyNode6 IsNot Nothing Then
                         Dim MyPivotGraphSetting6 As New PivotGraphSetting(SubMyNode6)
-                        If String.IsNullOrEmpty(MyPivotGraphSetting6.Name) = False Then
+                        If String.IsNullOrEmpty(MyPivotGraphSetting6.ItemName) = False Then
                             If mvarPivotGraphSettings Is Nothing Then
                                 mvarPivotGraphSettings = New PivotGraphSettings
                             End If

@@ -21,7 +21,7 @@ Partial Public Class PowerPanels
 		If MyValue.GetType() Is GetType(Cydalio.Connectors.Olap.Action) Then
 			Dim X As Cydalio.Connectors.Olap.Action
 			X = CType(MyValue, Cydalio.Connectors.Olap.Action)
-			Select Case X.ActionType
+			Select Case X.Type
 				Case ActionTypeEnum.ActionTypeUrl
 					Dim mySheet As Cydalio.Solutions.ReportSheetType
 					Dim myGroup As Cydalio.Solutions.ReportGroupType
@@ -118,7 +118,7 @@ Partial Public Class PowerPanels
 			If InterfaceType IsNot Nothing AndAlso InterfaceType.IsInterface Then
 				Dim Data As Cydalio.Common.ErrorInfo.IErrorInfoBase
 				Data = CType(MyData, Cydalio.Common.ErrorInfo.IErrorInfoBase)
-				MessageBox.Show(Data.DisplayError, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+				MessageBox.Show(Data.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				Exit Sub
 			End If
 		Catch ex As Exception

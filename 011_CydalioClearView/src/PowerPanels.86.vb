@@ -119,7 +119,7 @@ Partial Public Class PowerPanels
         End If
 
         Try
-            mvarMyMessage = "'" & MyServer.Address & "'"
+            mvarMyMessage = "'" & MyServer.RegisteredUrl & "'"
             mvarMyMessage = mvarMyMessage & " will be disconnected."
             mvarMyMessage = mvarMyMessage & vbNewLine
             mvarMyMessage = mvarMyMessage & " All Panels that are using the server reports will be cleared."
@@ -133,7 +133,7 @@ Partial Public Class PowerPanels
             If Me.DockingTabFill.TabPages.Count <= 0 Then Exit Try
             If Me.DockingTabFill.SelectedTab Is Nothing Then Exit Try
             Me.Cursor = Cursors.WaitCursor
-            Me.SetPanelProgress("Disconnecting from the Report Server '" & MyServer.Address & "'")
+            Me.SetPanelProgress("Disconnecting from the Report Server '" & MyServer.RegisteredUrl & "'")
             For Each mvarMyPage In Me.DockingTabFill.TabPages
                 ' Pages that do not implement IBaseDocumentHelper are skipped.
                 mvarType = mvarMyPage.GetType.GetInterface(GetType(IBaseDocumentHelper).ToString)

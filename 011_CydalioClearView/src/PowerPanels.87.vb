@@ -42,7 +42,7 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        If String.IsNullOrEmpty(MyReport.Xml) Then
+        If String.IsNullOrEmpty(MyReport.Command) Then
             Return
         End If
 
@@ -58,7 +58,7 @@ Partial Public Class PowerPanels
             ' With no resolver, DTDs and external entities referenced by the stored XML are
             ' not fetched while loading.
             MyXmlDocument.XmlResolver = Nothing
-            MyXmlDocument.LoadXml(MyReport.Xml)
+            MyXmlDocument.LoadXml(MyReport.Command)
             ' The XML is written to the new file first because the solution file is then
             ' looked up by that file name.
             MyXmlDocument.Save(ReportFileName)
@@ -86,13 +86,13 @@ Partial Public Class PowerPanels
 
             mySP.CVDocumentSource = CVDocumentSourceEnum.Dashboard
 
-            If Not String.IsNullOrEmpty(MyReport.Name) Then
+            If Not String.IsNullOrEmpty(MyReport.FullName) Then
                 ' Names longer than 35 characters keep the first 35 plus "...", so a
                 ' 40-character name shows as 38 characters.
-                If MyReport.Name.Length > 35 Then
-                    mySP.Text = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
+                If MyReport.FullName.Length > 35 Then
+                    mySP.Text = MyReport.FullName.Substring(0, System.Math.Min(35, MyReport.FullName.Length)) & "..."
                 Else
-                    mySP.Text = MyReport.Name
+                    mySP.Text = MyReport.FullName
                 End If
             Else
                 If MySolutionFile.Name.Length > 35 Then
@@ -170,8 +170,8 @@ Partial Public Class PowerPanels
             Case Cydalio.Win.OLAP.SQLTableEvents.ErrorMessage
                 If Not MyData Is Nothing Then
                     myerror = TryCast(MyData, ApplicationError)
-                    If Not String.IsNullOrEmpty(myerror.Message) Then
-                        MessageBox.Show(myerror.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    If Not String.IsNullOrEmpty(myerror.Description) Then
+                        MessageBox.Show(myerror.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
                 End If
                 SetPanelProgress("", False)
