@@ -134,10 +134,10 @@ Namespace Win.OLAP
           HasGraphs = Me.PivotGraphs.Count > 0 OrElse Me.PivotGraphs3D.Count > 0
           If HasGraphs Then
             If Me.PivotGraphs.Count > 0 Then
-              Me.ExecuteOperation(PivotTableOperations.DisplayGraph, Nothing)
+              Me.DoThisOperation(PivotTableOperations.DisplayGraph, Nothing)
             End If
             If Me.PivotGraphs3D.Count > 0 Then
-              Me.ExecuteOperation(PivotTableOperations.DisplayGraph3D, Nothing)
+              Me.DoThisOperation(PivotTableOperations.DisplayGraph3D, Nothing)
             End If
           Else
             Me.CloseGraph()

@@ -38,10 +38,10 @@ Partial Public MustInherit Class PivotTable
 
                 rg = Me.GetCellRange(MyRow, MyCol)
 
-                rg.r1 = prg.r1
-                rg.r2 = prg.r2
-                rg.c1 = prg.c1
-                rg.c2 = prg.c2
+                rg.r1 = prg.RowFrom
+                rg.r2 = prg.RowTo
+                rg.c1 = prg.ColumnFrom
+                rg.c2 = prg.ColumnTo
 
                 rg.Data = prg.Caption
 
@@ -75,10 +75,10 @@ Partial Public MustInherit Class PivotTable
 
                 rg1 = Me.GetCellRange(MyRow, MyCol)
 
-                rg1.r1 = prg1.r1
-                rg1.r2 = prg1.r2
-                rg1.c1 = prg1.c1
-                rg1.c2 = prg1.c2
+                rg1.r1 = prg1.RowFrom
+                rg1.r2 = prg1.RowTo
+                rg1.c1 = prg1.ColumnFrom
+                rg1.c2 = prg1.ColumnTo
 
                 rg1.Data = prg1.Caption
 

@@ -29,7 +29,7 @@ Partial Public MustInherit Class PivotTable
                         ' Check if the saved style is valid
                         If Not _pivotStyle.Value Is Nothing AndAlso Me.IsValidStyle(CStr(_pivotStyle.Value)) Then
                             ' Get the dimension style
-                            Dim _dimensionStyle As PivotStyle = Me.DimensionInfo.Item(_pivotStyle.Name)
+                            Dim _dimensionStyle As PivotStyle = Me.PivotStyles.Item(_pivotStyle.Name)
                             ' Get the grid style
                             Dim _ct As CellStyle = Me.Styles.Item(_pivotStyle.Name)
                             ' A saved name is applied only if it names both a grid style and an
@@ -40,7 +40,7 @@ Partial Public MustInherit Class PivotTable
                                 _ct.ParseString(CStr(_pivotStyle.Value))
                                 ' This records the text rebuilt from the grid style rather than
                                 ' the saved text, so the entry matches what the grid now holds.
-                                Me.DimensionInfo.Add(_pivotStyle.Name, GetType(String), _ct.BuildString())
+                                Me.PivotStyles.SetProperty(_pivotStyle.Name, GetType(String), _ct.BuildString())
                             End If
                         End If
                     Next
@@ -80,7 +80,7 @@ Partial Public MustInherit Class PivotTable
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxis, ctRow)
                 ' The text is built after SetStyle, so the recorded entry holds the applied
                 ' default look.
-                Me.DimensionInfo.Add("FixedRowHeaderStyle", GetType(String), ctRow.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), ctRow.BuildString())
             End If
 
             ' Row Total Fixed
@@ -88,14 +88,14 @@ Partial Public MustInherit Class PivotTable
                 ctRowTotal = Me.Styles.Item("FixedRowHeaderStyleParent")
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxisTotal, ctRowTotal)
                 ' add the fixed style parent
-                Me.DimensionInfo.Add("FixedRowHeaderStyleParent", GetType(String), ctRowTotal.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleParent", GetType(String), ctRowTotal.BuildString())
             End If
 
             ' Column header fixed
             If Not Me.Styles.Item("FixedColumnHeaderStyle") Is Nothing Then
                 ctColumn = Me.Styles.Item("FixedColumnHeaderStyle")
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxis, ctColumn)
-                Me.DimensionInfo.Add("FixedColumnHeaderStyle", GetType(String), ctColumn.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), ctColumn.BuildString())
             End If
 
             ' Column total fixed
@@ -103,21 +103,21 @@ Partial Public MustInherit Class PivotTable
                 ctColumnTotal = Me.Styles.Item("FixedColumnHeaderStyleParent")
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxisTotal, ctColumnTotal)
                 ' add the fixed style parent
-                Me.DimensionInfo.Add("FixedColumnHeaderStyleParent", GetType(String), ctColumnTotal.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleParent", GetType(String), ctColumnTotal.BuildString())
             End If
 
             ' Data cells
             If Not Me.Styles.Item("DataStyle") Is Nothing Then
                 ctData = Me.Styles.Item("DataStyle")
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_DataCells, ctData)
-                Me.DimensionInfo.Add("DataStyle", GetType(String), ctData.BuildString())
+                Me.PivotStyles.SetProperty("DataStyle", GetType(String), ctData.BuildString())
             End If
 
             ' Data summary cells
             If Not Me.Styles.Item("DataSumStyle") Is Nothing Then
                 ctDataSum = Me.Styles.Item("DataSumStyle")
                 Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_DataSum, ctDataSum)
-                Me.DimensionInfo.Add("DataSumStyle", GetType(String), ctDataSum.BuildString())
+                Me.PivotStyles.SetProperty("DataSumStyle", GetType(String), ctDataSum.BuildString())
             End If
 
         Catch ex As Exception
@@ -141,7 +141,7 @@ Partial Public MustInherit Class PivotTable
         Dim _ct As CellStyle
 
         ' set style information of the dimension
-        Me.DimensionInfo.Add(MyNewStyle.Name, GetType(String), MyNewStyle.BuildString())
+        Me.PivotStyles.SetProperty(MyNewStyle.Name, GetType(String), MyNewStyle.BuildString())
 
         ' Styles of the measures follow the data cells style
         If String.Equals(MyNewStyle.Name, "DataStyle") Then

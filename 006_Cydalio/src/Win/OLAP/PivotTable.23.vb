@@ -44,7 +44,7 @@ Namespace Win.OLAP
                 Dim MyAxisMember As XmlElement
                 Dim MemberNode As Xml.XmlNode
                 'XmlNodes
-                MemberNode = MyMdxQuery.GetAxisNode(PivotAxisIndex.ColumnAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisNode(PivotAxisIndex.AxisIndexColumn)
                 ' If the query has no node for this axis, the members are skipped, but the sort
                 ' and format nodes are still tried.
                 If Not MemberNode Is Nothing Then
@@ -64,7 +64,7 @@ Namespace Win.OLAP
                     Next
                 End If
 
-                MemberNode = MyMdxQuery.GetAxisSortNode(PivotAxisIndex.ColumnAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisSortNode(PivotAxisIndex.AxisIndexColumn)
                 If Not MemberNode Is Nothing Then
                     Me.NodeCollect(MemberNode)
                     Dim value As String = String.Empty
@@ -84,7 +84,7 @@ Namespace Win.OLAP
                     End If
                 End If
 
-                MemberNode = MyMdxQuery.GetAxisNumFormatNode(PivotAxisIndex.ColumnAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisNumFormatNode(PivotAxisIndex.AxisIndexColumn)
                 If Not MemberNode Is Nothing Then
                     Me.NodeCollect(MemberNode)
                     Dim value As String = String.Empty
@@ -125,7 +125,7 @@ Namespace Win.OLAP
                 Dim MyAxisMember As XmlElement
                 Dim MemberNode As Xml.XmlNode
                 'XmlNodes
-                MemberNode = MyMdxQuery.GetAxisNode(PivotAxisIndex.RowAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisNode(PivotAxisIndex.AxisIndexRow)
                 If Not MemberNode Is Nothing Then
                     Me.NodeCollect(MemberNode)
                     For Each parser_obj As ParserObject In MyParser.AllRowParserObjects
@@ -139,7 +139,7 @@ Namespace Win.OLAP
                     Next
                 End If
 
-                MemberNode = MyMdxQuery.GetAxisSortNode(PivotAxisIndex.RowAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisSortNode(PivotAxisIndex.AxisIndexRow)
                 If Not MemberNode Is Nothing Then
                     Me.NodeCollect(MemberNode)
                     Dim value As String = String.Empty
@@ -154,7 +154,7 @@ Namespace Win.OLAP
                     End If
                 End If
 
-                MemberNode = MyMdxQuery.GetAxisNumFormatNode(PivotAxisIndex.RowAxisIndex)
+                MemberNode = MyMdxQuery.GetAxisNumFormatNode(PivotAxisIndex.AxisIndexRow)
                 If Not MemberNode Is Nothing Then
                     Me.NodeCollect(MemberNode)
                     Dim value As String = String.Empty

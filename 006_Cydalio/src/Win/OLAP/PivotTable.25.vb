@@ -31,7 +31,7 @@ Namespace Win.OLAP
                 Dim CurrentChild As XmlNode
 
                 'save pivot graphs
-                If GraphList IsNot Nothing Then
+                If PivotGraphs IsNot Nothing Then
                     mySerializedObject = SerializeGraphs(MyPivotQuery)
                     If mySerializedObject IsNot Nothing Then
                         ' RemoveAll also drops the node's attributes. The node is rebuilt only
@@ -39,7 +39,7 @@ Namespace Win.OLAP
                         ' the save.
                         mySerializedObject.RemoveAll()
                         strXML = New Text.StringBuilder(String.Empty)
-                        For Each myPivotGraph As PivotGraph In GraphList
+                        For Each myPivotGraph As PivotGraph In PivotGraphs
                             ' Each graph becomes one XML fragment. The fragments are joined in
                             ' list order and written as the node's content in a single call.
                             strXML.Append(SerializeObjectWithOriginalTypes(myPivotGraph))
@@ -49,12 +49,12 @@ Namespace Win.OLAP
                 End If
 
                 'save 3D graphs
-                If GraphList3D IsNot Nothing Then
+                If PivotGraphs3D IsNot Nothing Then
                     CurrentChild = SerializeGraphs3D(MyPivotQuery)
                     If CurrentChild IsNot Nothing Then
                         CurrentChild.RemoveAll()
                         strXML = New Text.StringBuilder(String.Empty)
-                        For Each myPivotGraph3D As PivotGraph3D In GraphList3D
+                        For Each myPivotGraph3D As PivotGraph3D In PivotGraphs3D
                             strXML.Append(SerializeObjectWithOriginalTypes(myPivotGraph3D))
                         Next
                         SetNodeContent(CurrentChild, strXML.ToString)
@@ -180,15 +180,15 @@ Namespace Win.OLAP
             For Each myNode As XmlNode In mySerializedObject.ChildNodes
                 If String.Equals(myNode.LocalName, "Property") AndAlso myNode.ChildNodes IsNot Nothing AndAlso myNode.ChildNodes.Count > 0 Then
                     Dim CurrentName As XmlElement = myNode.Item("Name")
-                    If CurrentName IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementContent(CurrentName)) Then
+                    If CurrentName IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementInnerText(CurrentName)) Then
                         Dim CurrentValueType As XmlElement = myNode.Item("Type")
                         Dim CurrentValue As XmlElement = myNode.Item("Value")
                         ' An entry with an empty Value is dropped, even if its Name is present.
-                        If CurrentValue IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementContent(CurrentValue)) Then
+                        If CurrentValue IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementInnerText(CurrentValue)) Then
                             ' The stored type name gets "System." put in front, so "Int32"
                             ' resolves to System.Int32. With throwOnError set to False, a name
                             ' that does not resolve passes Nothing rather than throwing.
-                            PivotPropertyCollection.Add(GetElementContent(CurrentName), Type.GetType("System." & GetElementContent(CurrentValueType), False), GetElementContent(CurrentValue))
+                            PivotPropertyCollection.Add(GetElementInnerText(CurrentName), Type.GetType("System." & GetElementInnerText(CurrentValueType), False), GetElementInnerText(CurrentValue))
                         End If
                     End If
                 End If
@@ -217,8 +217,8 @@ Namespace Win.OLAP
             For Each myChild As XmlNode In mySerializedObject.ChildNodes
                 If String.Equals(myChild.LocalName, "PivotShowMode") AndAlso myChild.ChildNodes IsNot Nothing AndAlso myChild.ChildNodes.Count > 0 Then
                     PivotShowModeElement = myChild.Item("Value")
-                    If PivotShowModeElement IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementContent(PivotShowModeElement)) Then
-                        NewValue = StringToPivotShowMode(GetElementContent(PivotShowModeElement))
+                    If PivotShowModeElement IsNot Nothing AndAlso Not String.IsNullOrEmpty(GetElementInnerText(PivotShowModeElement)) Then
+                        NewValue = StringToPivotShowMode(GetElementInnerText(PivotShowModeElement))
                         ' Strings that convert to None are skipped, so they never reach
                         ' IntelligentTotals.
                         If NewValue <> PivotShowMode.None Then

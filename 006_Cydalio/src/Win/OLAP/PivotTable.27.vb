@@ -163,7 +163,7 @@ Namespace Win.OLAP
             Dim MyParserBoolean As Boolean
             Dim MyCurrentHierarchy As Cydalio.Connectors.Olap.Hierarchy
             If MyDataObject Is Nothing Then
-                MyResult = Cydalio.Olap.Data.PivotAxisIndex.Undefined
+                MyResult = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined
             Else
                 ' Types are compared exactly with Is, so an object whose type derives from one of
                 ' these classes matches no branch and yields Undefined.
@@ -171,22 +171,22 @@ Namespace Win.OLAP
                 If MyDataType Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Hierarchy)
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Level)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Level).ParentHierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Level).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.OlapParser.ParserLevel)) Then
                     ' A ParserLevel with no resolved Level cannot give a hierarchy, so it returns
                     ' Undefined at once.
                     If DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel).Level Is Nothing Then
-                        Return Cydalio.Olap.Data.PivotAxisIndex.Undefined
+                        Return Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined
                     End If
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel).Level.ParentHierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel).Level.Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Member)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member).ParentHierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Measure)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).ParentHierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Olap.Data.PivotFilter)) Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Olap.Data.PivotFilter).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).ParentHierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet)) Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
                 Else
@@ -196,7 +196,7 @@ Namespace Win.OLAP
                 ' Undefined. Only a known hierarchy is looked up in PivotAxes.
                 MyParserBoolean = (MyCurrentHierarchy Is Nothing)
                 If MyParserBoolean Then
-                    MyResult = Cydalio.Olap.Data.PivotAxisIndex.Undefined
+                    MyResult = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined
                 Else
                     MyResult = PivotAxes.GetPivotAxisIndex(MyCurrentHierarchy)
                 End If

@@ -33,7 +33,7 @@ Partial Public MustInherit Class PivotTable
         tRequestedAxisID = CType(-2, PivotAxisIndex)
 
         'Without a member or its hierarchy there is no axis to find
-        If MyMember Is Nothing OrElse MyMember.ParentHierarchy Is Nothing Then Return tRequestedAxisID
+        If MyMember Is Nothing OrElse MyMember.Hierarchy Is Nothing Then Return tRequestedAxisID
 
         'Look for the hierarchy on the columns
         If CInt(tRequestedAxisID) = -2 Then
@@ -42,7 +42,7 @@ Partial Public MustInherit Class PivotTable
 
             ' Hierarchies are matched by unique name. Columns are checked first, so a hierarchy
             ' found there is never looked up on the rows.
-            If PivotData.Axis(0).CustomHierarchies(MyMember.ParentHierarchy.UniqueName) IsNot Nothing Then
+            If PivotData.Axis(0).CustomHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
                 Return PivotAxisIndex.Columns
             End If
         End If
@@ -53,7 +53,7 @@ Partial Public MustInherit Class PivotTable
             If PivotData.Axis.Count <= 1 Then Return tRequestedAxisID
             If PivotData.Axis(1).CustomHierarchies.Count <= 0 Then Return tRequestedAxisID
 
-            If PivotData.Axis(1).CustomHierarchies(MyMember.ParentHierarchy.UniqueName) IsNot Nothing Then
+            If PivotData.Axis(1).CustomHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
                 Return PivotAxisIndex.Rows
             End If
         End If

@@ -207,7 +207,7 @@ Partial   Public MustInherit Class PivotTable
 
                         ' At this point mvarParserBuilder still holds the builder from before this
                         ' move; it is replaced only further down.
-                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.PivotName, True)
+                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     End If
                 End If
 
@@ -219,7 +219,7 @@ Partial   Public MustInherit Class PivotTable
                 mvarParserBuilder = MyParserBuilder.Clone(True)
 
                 Dim str As String
-                str = mvarParserBuilder.PivotName
+                str = mvarParserBuilder.DefaultMdx
 
                 ' With an empty or missing pivot name, the builder and data source are still
                 ' swapped, but no query is executed.
@@ -285,7 +285,7 @@ Partial   Public MustInherit Class PivotTable
                     Else
 
 
-                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.PivotName, True)
+                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     End If
                 End If
 
@@ -295,7 +295,7 @@ Partial   Public MustInherit Class PivotTable
 
                 mvarParserBuilder = MyParserBuilder.Clone(True)
                 Dim str As String
-                str = mvarParserBuilder.PivotName
+                str = mvarParserBuilder.DefaultMdx
 
 
                 If Not String.IsNullOrEmpty(str) Then

@@ -51,12 +51,12 @@ Partial Public MustInherit Class PivotTable
                         Else
                             ' This runs before the builder is replaced, so the new PivotData uses
                             ' the MDX of the builder that was current before this step.
-                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
                         End If
                     End If
                     wParser = CType(wHistory.Tag, Cydalio.OlapParser.ParserBuilder)
                     mvarParserBuilder = wParser.Clone(True)
-                    wMdX = mvarParserBuilder.MDXStr
+                    wMdX = mvarParserBuilder.DefaultMdx
                     wToExecute = Not String.IsNullOrEmpty(wMdX)
                     If wToExecute Then
                         ExecuteQuery(wMdX, False)
@@ -104,12 +104,12 @@ Partial Public MustInherit Class PivotTable
                         If wToExecute Then
                             mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
                         Else
-                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.MDXStr, True)
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
                         End If
                     End If
                     wParser = CType(wHistory.Tag, Cydalio.OlapParser.ParserBuilder)
                     mvarParserBuilder = wParser.Clone(True)
-                    wMdX = mvarParserBuilder.MDXStr
+                    wMdX = mvarParserBuilder.DefaultMdx
                     wToExecute = Not String.IsNullOrEmpty(wMdX)
                     If wToExecute Then
                         ExecuteQuery(wMdX, False)

@@ -48,7 +48,7 @@ Namespace Win.OLAP
           If Me.Query.Hierarchies.Find(MyHier.UniqueName) Is Nothing Then
             ' Origins not matched below keep this default icon.
             IconIndex = 57
-            Select Case MyHier.Origin
+            Select Case MyHier.HierarchyOrigin
               Case HierarchyOriginEnum.OLAP
                 IconIndex = 57
               Case HierarchyOriginEnum.Relational
@@ -56,10 +56,10 @@ Namespace Win.OLAP
               Case HierarchyOriginEnum.Calculated
                 IconIndex = 56
             End Select
-            Item = New ToolStripMenuItem(MyHier.DisplayName, Icons.Images(IconIndex))
+            Item = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
             ' The tooltip is set only when the help text says more than the caption does.
-            If Not String.IsNullOrEmpty(MyHier.WinHelp) AndAlso Not String.Equals(MyHier.WinHelp, MyHier.DisplayName) Then
-              Item.ToolTipText = MyHier.WinHelp
+            If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
+              Item.ToolTipText = MyHier.Description
             End If
             Item.Tag = MyHier
             MyMenu.DropDownItems.Add(Item)
@@ -95,7 +95,7 @@ Namespace Win.OLAP
       Try
         If MyDimension.HierarchyGroups IsNot Nothing AndAlso MyDimension.HierarchyGroups.Count > 0 Then
           For Each MyGroup As HierarchyGroup In MyDimension.HierarchyGroups
-            Item = New ToolStripMenuItem(MyGroup.DisplayName, Icons.Images(9))
+            Item = New ToolStripMenuItem(MyGroup.Caption, Icons.Images(9))
             Item.Tag = MyGroup
             If MyGroup.Hierarchies.Count > 0 Then
               For Each MyHier As Hierarchy In MyGroup.Hierarchies
@@ -103,9 +103,9 @@ Namespace Win.OLAP
                   ' A hierarchy is listed under a group only when its HierarchyGroupID equals the
                   ' group's DisplayName, so changing a group's display text drops its hierarchies
                   ' from this submenu.
-                  If String.Equals(MyHier.HierarchyGroupID, MyGroup.DisplayName) Then
+                  If String.Equals(MyHier.HierarchyGroupID, MyGroup.Caption) Then
                     IconIndex = 57
-                    Select Case MyHier.Origin
+                    Select Case MyHier.HierarchyOrigin
                       Case HierarchyOriginEnum.OLAP
                         IconIndex = 57
                       Case HierarchyOriginEnum.Relational
@@ -113,9 +113,9 @@ Namespace Win.OLAP
                       Case HierarchyOriginEnum.Calculated
                         IconIndex = 56
                     End Select
-                    Item2 = New ToolStripMenuItem(MyHier.DisplayName, Icons.Images(IconIndex))
-                    If Not String.IsNullOrEmpty(MyHier.WinHelp) AndAlso Not String.Equals(MyHier.WinHelp, MyHier.DisplayName) Then
-                      Item2.ToolTipText = MyHier.WinHelp
+                    Item2 = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
+                    If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
+                      Item2.ToolTipText = MyHier.Description
                     End If
                     Item2.Tag = MyHier
                     Item.DropDownItems.Add(Item2)
@@ -136,7 +136,7 @@ Namespace Win.OLAP
             ' straight onto the dimension menu after the groups.
             If MyHier.HierarchyGroup Is Nothing Then
               IconIndex = 57
-              Select Case MyHier.Origin
+              Select Case MyHier.HierarchyOrigin
                 Case HierarchyOriginEnum.OLAP
                   IconIndex = 57
                 Case HierarchyOriginEnum.Relational
@@ -144,9 +144,9 @@ Namespace Win.OLAP
                 Case HierarchyOriginEnum.Calculated
                   IconIndex = 56
               End Select
-              Item = New ToolStripMenuItem(MyHier.DisplayName, Icons.Images(IconIndex))
-              If Not String.IsNullOrEmpty(MyHier.WinHelp) AndAlso Not String.Equals(MyHier.WinHelp, MyHier.DisplayName) Then
-                Item.ToolTipText = MyHier.WinHelp
+              Item = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
+              If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
+                Item.ToolTipText = MyHier.Description
               End If
               Item.Tag = MyHier
               MyMenu.DropDownItems.Add(Item)
