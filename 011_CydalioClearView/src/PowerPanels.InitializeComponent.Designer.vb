@@ -3228,6 +3228,8 @@ Partial Class PowerPanels
         Me.RGGraph3DProjections.Items.Add(Me.rnbRotationZ)
         AddHandler Me.rnbRotationZ.ValueChanged, AddressOf Me.OnGraph3DEffects
         ' The explorer buttons whose large images PrepareIcons32 collects (blank placeholders).
+        Me.RBDistributionExplorer = New C1.Win.C1Ribbon.RibbonSplitButton()
+        Me.RBDistributionExplorer.Name = "RBDistributionExplorer"
         Me.RBDistributionExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
         '
         'rbtnConditionalExplorer
