@@ -103,49 +103,49 @@ Namespace Win.OLAP
                     Case GetType(Cydalio.Connectors.Olap.Hierarchy).FullName
                         ' An item already in the table gets None, so the same item cannot be
                         ' dropped twice. Anything else is offered as Copy.
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.Level).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.Member).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.Measure).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Olap.Data.PivotFilter).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.CalculatedMember).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.CalculatedSet).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy
                         End If
                     Case GetType(Cydalio.Connectors.Olap.NamedSet).FullName
-                        If Me.ContainsItem(EventArgs.Data.GetData(mvarDragItem)) Then
+                        If Me.IsDragOverHierarchyPresent(EventArgs.Data.GetData(mvarDragItem)) Then
                             EventArgs.Effect = DragDropEffects.None
                         Else
                             EventArgs.Effect = DragDropEffects.Copy

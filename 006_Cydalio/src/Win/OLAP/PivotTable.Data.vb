@@ -352,6 +352,31 @@ Namespace Win.OLAP
                 End Select
             End Get
         End Property
+
+        ' The named colours the theme properties above return.
+        Friend Shared Function GetBlack() As Color
+            Return Color.Black
+        End Function
+
+        Friend Shared Function GetRed() As Color
+            Return Color.Red
+        End Function
+
+        Friend Shared Function GetSilver() As Color
+            Return Color.Silver
+        End Function
+
+        Friend Shared Function GetDarkSilver() As Color
+            Return Color.DarkGray
+        End Function
+
+        Friend Shared Function GetBlueDark() As Color
+            Return Color.DarkBlue
+        End Function
+
+        Friend Shared Function GetDarkBlue() As Color
+            Return Color.DarkBlue
+        End Function
 #End Region
 
 

@@ -50,25 +50,25 @@ Namespace Win.OLAP
                     MyHierarchy = DirectCast(MyDataObject, Hierarchy)
 
                 Case MyDataObject.GetType() Is GetType(Level)
-                    MyHierarchy = DirectCast(MyDataObject, Level).ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, Level).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(ParserLevel)
                     If DirectCast(MyDataObject, ParserLevel).Level Is Nothing Then
                         Return True
                     End If
-                    MyHierarchy = DirectCast(MyDataObject, ParserLevel).Level.ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, ParserLevel).Level.Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(Member)
-                    MyHierarchy = DirectCast(MyDataObject, Member).ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, Member).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(Measure)
-                    MyHierarchy = DirectCast(MyDataObject, Measure).ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, Measure).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(PivotFilter)
                     MyHierarchy = DirectCast(MyDataObject, PivotFilter).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(CalculatedMember)
-                    MyHierarchy = DirectCast(MyDataObject, CalculatedMember).ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, CalculatedMember).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(CalculatedSet)
                     MyHierarchy = DirectCast(MyDataObject, CalculatedSet).ParentHierarchy
@@ -77,12 +77,12 @@ Namespace Win.OLAP
                     MySet = DirectCast(MyDataObject, NamedSet)
                     ' A named set with no parent hierarchies sets nothing and so is reported as
                     ' present.
-                    If MySet.ParentHierarchies.Count = 1 Then
-                        MyHierarchy = MySet.ParentHierarchies(0)
-                    ElseIf MySet.ParentHierarchies.Count > 1 Then
+                    If MySet.Heirarchies.Count = 1 Then
+                        MyHierarchy = MySet.Heirarchies(0)
+                    ElseIf MySet.Heirarchies.Count > 1 Then
                         ' Every parent hierarchy must come from the query's catalog, connection
                         ' and cube; a single mismatch reports the whole set as present.
-                        For Each CurrentHierarchy In MySet.ParentHierarchies
+                        For Each CurrentHierarchy In MySet.Heirarchies
                             If Not String.Equals(CurrentHierarchy.ParentCatalog.Name.ToUpper(), Me.ParserBuilder.Cube.ParentCatalog.Name.ToUpper()) Then
                                 Return True
                             End If
@@ -95,7 +95,7 @@ Namespace Win.OLAP
                         Next
                         ' Unlike the single-hierarchy path below, a hierarchy that sits on the
                         ' filter axis also counts as present here.
-                        For Each MyItem In MySet.ParentHierarchies
+                        For Each MyItem In MySet.Heirarchies
                             mIndex = Me.PivotQuery.GetAxisIndex(MyItem)
                             If mIndex <> PivotAxisIndex.None Then
                                 Return True
