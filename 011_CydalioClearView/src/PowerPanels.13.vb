@@ -166,32 +166,32 @@ Partial Public Class PowerPanels
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
                 ' Page 0 holds the ranges. The explorer is shown before the page is chosen and the
                 ' ranges are reloaded.
-                Me.DistributionExplorer.TabMain.SelectedIndex = 0
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 0
                 Me.DistributionExplorer.LoadRanges()
                 Me.DistributionExplorer.Refresh()
 
             Case MySender Is Me.RBDistributionExplorer
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
-                Me.DistributionExplorer.TabMain.SelectedIndex = 0
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 0
                 Me.DistributionExplorer.LoadRanges()
                 Me.DistributionExplorer.Refresh()
 
             Case MySender Is Me.RBDistributionShowRanges
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
-                Me.DistributionExplorer.TabMain.SelectedIndex = 0
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 0
                 Me.DistributionExplorer.LoadRanges()
                 Me.DistributionExplorer.Refresh()
 
             Case MySender Is Me.RBDistributionShowRangeData
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
                 ' Range Data opens page 1. The other branches open page 0.
-                Me.DistributionExplorer.TabMain.SelectedIndex = 1
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 1
                 Me.DistributionExplorer.LoadRanges()
                 Me.DistributionExplorer.Refresh()
 
             Case MySender Is Me.RBDistributionCheckAll
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
-                Me.DistributionExplorer.TabMain.SelectedIndex = 0
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 0
                 Me.DistributionExplorer.CheckAll()
                 ' The check-change handler is called directly, with no sender, after the bulk
                 ' check. The ranges are not reloaded here.
@@ -200,7 +200,7 @@ Partial Public Class PowerPanels
 
             Case MySender Is Me.RBDistributionUnCheckAll
                 OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
-                Me.DistributionExplorer.TabMain.SelectedIndex = 0
+                Me.DistributionExplorer.TabMain.SelectedPageIndex = 0
                 Me.DistributionExplorer.UnCheckAll()
                 OnDistributionCheckChanged(Nothing, System.EventArgs.Empty)
                 Me.DistributionExplorer.Refresh()

@@ -164,11 +164,11 @@ Partial Public Class PowerPanels
         ' current tab.
         Select Case True
             Case MySender Is RGGraphChartArea
-                Graph2DStylesExplorer.TabMain.SelectedIndex = 0
+                Graph2DStylesExplorer.TabMain.SelectedPageIndex = 0
             Case MySender Is RGGraphPlotArea
-                Graph2DStylesExplorer.TabMain.SelectedIndex = 1
+                Graph2DStylesExplorer.TabMain.SelectedPageIndex = 1
             Case MySender Is RGGraphLegend
-                Graph2DStylesExplorer.TabMain.SelectedIndex = 2
+                Graph2DStylesExplorer.TabMain.SelectedPageIndex = 2
         End Select
 
         ' The Chart style is passed whichever tab was selected.

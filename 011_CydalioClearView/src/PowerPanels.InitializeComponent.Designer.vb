@@ -3274,9 +3274,25 @@ Partial Class PowerPanels
         Me.rbtnSegmentationExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
         Me.rbtnSegmentationExplorer.SmallImage = New System.Drawing.Bitmap(16, 16)
         Me.RGSegmentationAnalysisSettings.Items.Add(Me.rbtnSegmentationExplorer)
+        '
+        'RGGraphPlotArea
+        '
+        Me.RGGraphPlotArea = New C1.Win.C1Ribbon.RibbonGroup()
+        Me.RGGraphPlotArea.Name = "RGGraphPlotArea"
+        Me.RGGraphPlotArea.Text = "Plot Area"
+        Me.RTGraph.Groups.Add(Me.RGGraphPlotArea)
+        '
+        'RGGraphLegend
+        '
+        Me.RGGraphLegend = New C1.Win.C1Ribbon.RibbonGroup()
+        Me.RGGraphLegend.Name = "RGGraphLegend"
+        Me.RGGraphLegend.Text = "Legend"
+        Me.RTGraph.Groups.Add(Me.RGGraphLegend)
     End Sub
 
 #End Region
+    Friend WithEvents RGGraphPlotArea As C1.Win.C1Ribbon.RibbonGroup
+    Friend WithEvents RGGraphLegend As C1.Win.C1Ribbon.RibbonGroup
     Friend WithEvents rbtnSegmentationExplorer As C1.Win.C1Ribbon.RibbonButton
     Friend WithEvents rbtnConditionalExplorer As C1.Win.C1Ribbon.RibbonButton
     Friend WithEvents picExtraImage1 As System.Windows.Forms.PictureBox
