@@ -67,13 +67,13 @@ Partial Public MustInherit Class PivotTable
         ' Errors are swallowed here, so hierarchies switched before a failure stay switched, and
         ' the flag keeps whatever it had reached.
         Try
-            For Each hierarchy As ParserHierarchy In mvarParserBuilder.Rows
+            For Each hierarchy As ParserHierarchy In mvarParserBuilder.RowParser.ParserHierarchies
                 If hierarchy.DisplayMode <> MyMode Then
                     hierarchy.DisplayMode = MyMode
                     _DimensionHasTotal = True
                 End If
             Next
-            For Each hierarchy As ParserHierarchy In mvarParserBuilder.Cols
+            For Each hierarchy As ParserHierarchy In mvarParserBuilder.ColumnParser.ParserHierarchies
 
                 If hierarchy.DisplayMode <> MyMode Then
                     hierarchy.DisplayMode = MyMode
@@ -88,15 +88,15 @@ Partial Public MustInherit Class PivotTable
         If _DimensionHasTotal = False Then Exit Sub
 
         Try
-            For Each mHierarchy As PivotHierarchy In Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Columns).Hierarchies
+            For Each mHierarchy As PivotHierarchy In Me.PivotData.PivotAxes(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn).PivotHierarchies
                 If mHierarchy.DisplayMode = MyMode Then Continue For
                 mHierarchy.DisplayMode = MyMode
             Next
             ' The rows axis is only touched when more than one axis exists and it has hierarchies;
             ' the columns axis is indexed without this check.
-            If Me.PivotData.Axis.Count > 1 AndAlso _
-               Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Rows).Hierarchies.Count > 0 Then
-                For Each mHierarchy As PivotHierarchy In Me.PivotData.Axis(Cydalio.Olap.Data.PivotAxisType.Rows).Hierarchies
+            If Me.PivotData.PivotAxes.Count > 1 AndAlso _
+               Me.PivotData.PivotAxes(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow).PivotHierarchies.Count > 0 Then
+                For Each mHierarchy As PivotHierarchy In Me.PivotData.PivotAxes(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow).PivotHierarchies
                     If mHierarchy.DisplayMode = MyMode Then Continue For
                     mHierarchy.DisplayMode = MyMode
                 Next
@@ -120,7 +120,7 @@ Partial Public MustInherit Class PivotTable
             If Not Me.HasPrintControls Then
                 Return -1
             End If
-            Dim Prop As PivotProperty = Me.MasterProperty("FixedRowHeight")
+            Dim Prop As PivotProperty = Me.PivotProperties("FixedRowHeight")
             If Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing Then
                 Return Prop.Value
             Else
@@ -132,7 +132,7 @@ Partial Public MustInherit Class PivotTable
             If Not Me.HasPrintControls Then
                 Exit Property
             End If
-            Me.MasterProperty("FixedRowHeight", GetType(Integer)) = value
+            Me.PivotProperties.SetProperty("FixedRowHeight", GetType(Integer), value)
 
         End Set
     End Property

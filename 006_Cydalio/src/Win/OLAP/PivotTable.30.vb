@@ -37,23 +37,23 @@ Partial Public MustInherit Class PivotTable
 
         'Look for the hierarchy on the columns
         If CInt(tRequestedAxisID) = -2 Then
-            If PivotData.Axis Is Nothing OrElse PivotData.Axis.Count <= 0 OrElse _
-                PivotData.Axis(0).CustomHierarchies.Count <= 0 Then Return tRequestedAxisID
+            If PivotData.PivotAxes Is Nothing OrElse PivotData.PivotAxes.Count <= 0 OrElse _
+                PivotData.PivotAxes(0).PivotHierarchies.Count <= 0 Then Return tRequestedAxisID
 
             ' Hierarchies are matched by unique name. Columns are checked first, so a hierarchy
             ' found there is never looked up on the rows.
-            If PivotData.Axis(0).CustomHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
+            If PivotData.PivotAxes(0).PivotHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
                 Return PivotAxisIndex.Columns
             End If
         End If
 
         'Look for the hierarchy on the rows
         If CInt(tRequestedAxisID) = -2 Then
-            If PivotData.Axis Is Nothing Then Return tRequestedAxisID
-            If PivotData.Axis.Count <= 1 Then Return tRequestedAxisID
-            If PivotData.Axis(1).CustomHierarchies.Count <= 0 Then Return tRequestedAxisID
+            If PivotData.PivotAxes Is Nothing Then Return tRequestedAxisID
+            If PivotData.PivotAxes.Count <= 1 Then Return tRequestedAxisID
+            If PivotData.PivotAxes(1).PivotHierarchies.Count <= 0 Then Return tRequestedAxisID
 
-            If PivotData.Axis(1).CustomHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
+            If PivotData.PivotAxes(1).PivotHierarchies(MyMember.Hierarchy.UniqueName) IsNot Nothing Then
                 Return PivotAxisIndex.Rows
             End If
         End If
@@ -111,10 +111,10 @@ Partial Public MustInherit Class PivotTable
         If PivotData Is Nothing Then Exit Sub
 
         Dim tPivotData As PivotData = PivotData
-        If tPivotData.Axis Is Nothing OrElse tPivotData.Axis.Count <= 0 Then Exit Sub
+        If tPivotData.PivotAxes Is Nothing OrElse tPivotData.PivotAxes.Count <= 0 Then Exit Sub
 
-        If tPivotData.Axis(0).CustomHierarchies.Count > 0 Then
-            For Each tPivotHierarchy As PivotHierarchy In tPivotData.Axis(0).CustomHierarchies
+        If tPivotData.PivotAxes(0).PivotHierarchies.Count > 0 Then
+            For Each tPivotHierarchy As PivotHierarchy In tPivotData.PivotAxes(0).PivotHierarchies
                 ' Adds to what the caller passed in; existing entries are not cleared.
                 MyHierarchies.Add(tPivotHierarchy.Hierarchy)
             Next tPivotHierarchy
@@ -132,12 +132,12 @@ Partial Public MustInherit Class PivotTable
         If PivotData Is Nothing Then Exit Sub
 
         Dim tPivotData As PivotData = PivotData
-        If tPivotData.Axis Is Nothing OrElse tPivotData.Axis.Count <= 0 Then Exit Sub
+        If tPivotData.PivotAxes Is Nothing OrElse tPivotData.PivotAxes.Count <= 0 Then Exit Sub
 
         ' Axis(1) exists only when there are two axes; a one-axis layout leaves the collection
         ' empty.
-        If tPivotData.Axis.Count > 1 AndAlso tPivotData.Axis(1).CustomHierarchies.Count > 0 Then
-            For Each tPivotHierarchy As PivotHierarchy In tPivotData.Axis(1).CustomHierarchies
+        If tPivotData.PivotAxes.Count > 1 AndAlso tPivotData.PivotAxes(1).PivotHierarchies.Count > 0 Then
+            For Each tPivotHierarchy As PivotHierarchy In tPivotData.PivotAxes(1).PivotHierarchies
                 MyHierarchies.Add(tPivotHierarchy.Hierarchy)
             Next tPivotHierarchy
         End If
