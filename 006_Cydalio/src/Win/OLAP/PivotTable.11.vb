@@ -28,14 +28,14 @@ Namespace Win.OLAP
     Public Property ShowPlusMinusImages() As Boolean Implements IPivotTable.ShowPlusMinusImages
       Get
         ' A missing or empty property counts as False.
-        Dim MyProp As PivotProperty = Me.[Property]("ShowPlusMinusImages")
+        Dim MyProp As PivotProperty = Me.PivotProperties("ShowPlusMinusImages")
         If MyProp IsNot Nothing AndAlso MyProp.Value() IsNot Nothing Then
           Return CBool(MyProp.Value())
         End If
         Return False
       End Get
       Set(ByVal MyValue As Boolean)
-        Me.[Property]("ShowPlusMinusImages", GetType(Boolean)) = MyValue
+        Me.PivotProperties.SetProperty("ShowPlusMinusImages", GetType(Boolean), MyValue)
         ' The four style updates are wrapped in one update batch so the grid repaints once.
         Me.BeginUpdate()
         Me.UpdatePlusMinusImages()
@@ -84,7 +84,7 @@ Namespace Win.OLAP
 
     Protected Property IsEditor() As Boolean
       Get
-        Dim MyProp As PivotProperty = Me.[Property]("IsEditor")
+        Dim MyProp As PivotProperty = Me.PivotProperties("IsEditor")
         Dim HasProp As Boolean
         If MyProp IsNot Nothing Then
           If MyProp.Value() IsNot Nothing Then
@@ -98,7 +98,7 @@ Namespace Win.OLAP
         Return False
       End Get
       Set(ByVal MyValue As Boolean)
-        Me.[Property]("IsEditor", GetType(Boolean)) = MyValue
+        Me.PivotProperties.SetProperty("IsEditor", GetType(Boolean), MyValue)
       End Set
     End Property
 

@@ -115,7 +115,7 @@ Namespace Win.OLAP
             ' The Measures group is only added when at least one measure exists, so the count of
             ' top-level nodes and the index of every later group shift by one. Callers should find
             ' a group by its text or by its leaves' Tags, not by position.
-            If Me.Properties.Measures IsNot Nothing AndAlso Me.Properties.Measures.Count > 0 Then
+            If Me.PivotMeasures IsNot Nothing AndAlso Me.PivotMeasures.Count > 0 Then
                 segment = MyTreeView.Nodes.Add("Measures")
                 AddToList = Not (segment Is Nothing)
                 If AddToList Then
@@ -124,7 +124,7 @@ Namespace Win.OLAP
                     ' One node per measure, in collection order. Two measures with the same Name
                     ' show the same text, but they stay separate nodes because each Tag holds its
                     ' own object.
-                    For Each mes As PivotMeasure In Me.Properties.Measures
+                    For Each mes As PivotMeasure In Me.PivotMeasures
                         branchNode = segment.Nodes.Add(mes.Name)
                         branchNode.ImageIndex = 99
                         branchNode.SelectedImageIndex = 99

@@ -107,12 +107,12 @@ Namespace Win.OLAP
                 Dim CurrentChild As XmlElement
 
                 Try
-                    If PivotPropertyCollection.Count > 0 Then
+                    If PivotProperties.Count > 0 Then
                         Dim Node As XmlNode
                         Node = SerializePivotProperties(MyPivotQuery)
                         If Node IsNot Nothing Then
                             Node.RemoveAll()
-                            For Each myPivotProperty As PivotProperty In PivotPropertyCollection
+                            For Each myPivotProperty As PivotProperty In PivotProperties
                                 CurrentChild = CType(AddChildElement(MyPivotQuery.XMLDoc, CType(Node, XmlElement), "Property"), XmlElement)
                                 If CurrentChild IsNot Nothing Then
                                     ' Only the name is written. ParsePivotProperties skips any
@@ -171,7 +171,7 @@ Namespace Win.OLAP
 
             ' The collection is cleared first, so a query with no properties node or an empty one
             ' ends up with no properties.
-            PivotPropertyCollection.Clear()
+            PivotProperties.Clear()
             mySerializedObject = SerializePivotProperties(MyPivotQuery)
             If mySerializedObject Is Nothing OrElse mySerializedObject.ChildNodes Is Nothing OrElse mySerializedObject.ChildNodes.Count = 0 Then
                 Return
@@ -188,7 +188,7 @@ Namespace Win.OLAP
                             ' The stored type name gets "System." put in front, so "Int32"
                             ' resolves to System.Int32. With throwOnError set to False, a name
                             ' that does not resolve passes Nothing rather than throwing.
-                            PivotPropertyCollection.Add(GetElementInnerText(CurrentName), Type.GetType("System." & GetElementInnerText(CurrentValueType), False), GetElementInnerText(CurrentValue))
+                            PivotProperties.SetProperty(GetElementInnerText(CurrentName), Type.GetType("System." & GetElementInnerText(CurrentValueType), False), GetElementInnerText(CurrentValue))
                         End If
                     End If
                 End If

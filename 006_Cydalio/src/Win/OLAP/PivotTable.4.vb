@@ -403,21 +403,21 @@ Partial Public MustInherit Class PivotTable
 
             With Me
 
-                If .mvarPivotProperty Is Nothing Then
+                If .mvarPivotProperties Is Nothing Then
                     Exit Property
                 End If
 
                 ' The MDX text is taken before the stored value changes, and the parser properties
                 ' are not updated here.
                 MyMDX = CStr(.mvarParserBuilder)
-                blnUseCrossProductInColumns = CBool(.mvarPivotProperty("UseCrossProductInColumns").PropertyValue)
+                blnUseCrossProductInColumns = CBool(.mvarPivotProperties("UseCrossProductInColumns").Value)
 
                 ' Exit when the value is unchanged, so the query is not run a second time.
                 If blnUseCrossProductInColumns = value Then
                     Exit Property
                 End If
 
-                .mvarPivotProperty("UseCrossProductInColumns").PropertyValue = value
+                .mvarPivotProperties("UseCrossProductInColumns").Value = value
 
                 ' Turning column cross products off also assigns UseGenerateInRows. That setter
                 ' changes the row axis and may run its own query before the query below.
