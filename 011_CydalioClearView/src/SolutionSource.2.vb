@@ -109,9 +109,8 @@ Partial Public Class SolutionSource
                 InitialiseNewDashboardMenus(mnuSolutionItem)
 
                 ' Level 3 and above adds server adding and Change Data Source around the shared
-                ' entries. Lower levels only see New Dashboards and Remove Solution. This check
-                ' reads OwnerControl.LicenseLevel, while the folder menu reads Me.LicenseLevel.
-                If OwnerControl.LicenseLevel > 2 Then
+                ' entries. Lower levels only see New Dashboards and Remove Solution.
+                If Me.License > 2 Then
                     PopupMenu.Items.Add(mnuAddServer)
                     PopupMenu.Items.Add(New ToolStripSeparator)
                     PopupMenu.Items.Add(mnuSolutionItem)
@@ -262,7 +261,7 @@ Partial Public Class SolutionSource
                 ' The query, editor and DAX items need licence level 3 or above. The trailing
                 ' separator belongs to this block, so lower levels start the submenu directly with
                 ' New Dashboards.
-                If Me.LicenseLevel > 2 Then
+                If Me.License > 2 Then
                     mnuFolderNewItem = New ToolStripMenuItem(strNewOlapQuery & "...")
                     AddHandler mnuFolderNewItem.Click, AddressOf OnMenuNewOlapQuery
                     mnuFolderNewItem.Tag = MyDataObject
@@ -286,7 +285,7 @@ Partial Public Class SolutionSource
 
                 ' The separator sits inside the licence block so that lower levels get only New
                 ' Dashboards, a separator and New Folder, with no doubled divider.
-                If Me.LicenseLevel > 2 Then
+                If Me.License > 2 Then
                     mnuFolderNew.DropDownItems.Add(New ToolStripSeparator)
                     mnuFolderNewItem = New ToolStripMenuItem(strNewSegmentationAnalysis & "...")
                     AddHandler mnuFolderNewItem.Click, AddressOf OnMenuNewSegmentationAnalysis
@@ -300,9 +299,9 @@ Partial Public Class SolutionSource
 
                 mnuFolderNew.DropDownItems.Add(New ToolStripSeparator)
                 mnuFolderNewItem = New ToolStripMenuItem(strNewFolder & "...")
-                ' This icon comes from OwnerControl's ImageList, not this tree's, so index 9
+                ' This icon comes from the main window's ImageList16, not this tree's, so index 9
                 ' refers to the owner's list.
-                mnuFolderNewItem.Image = OwnerControl.ImageList.Images(9)
+                mnuFolderNewItem.Image = Me.Caller.ImageList16.Images(9)
                 AddHandler mnuFolderNewItem.Click, AddressOf OnMenuNewFolder
                 mnuFolderNewItem.Tag = MyDataObject
                 mnuFolderNew.DropDownItems.Add(mnuFolderNewItem)
@@ -401,10 +400,10 @@ Partial Public Class SolutionSource
                 AddHandler mnuFileRename.Click, AddressOf OnMenuRename
                 mnuFileRename.Tag = MyDataObject
                 AddHandler mnuFileEdit.Click, AddressOf OnMenuEdit
-                ' OwnerControl must implement ISolutionClientObjects, or this cast throws and no
+                ' The main window must implement ISolutionClientObjects, or this cast throws and no
                 ' file menu is built. Edit is disabled while the file is already open, but Execute
                 ' stays available.
-                mnuFileEdit.Enabled = Not CType(OwnerControl, ISolutionClientObjects).IsSolutionFileOpened(oSolutionFile)
+                mnuFileEdit.Enabled = Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(oSolutionFile)
                 mnuFileEdit.Tag = MyDataObject
                 AddHandler mnuFileProperties.Click, AddressOf OnMenuProperties
                 mnuFileProperties.Image = Me.ImageList.Images(18)
@@ -428,4 +427,27 @@ Partial Public Class SolutionSource
 
     End Sub
 
+    ''' <summary>
+    ''' The captions of the solution explorer's context menu.
+    ''' </summary>
+    Private Const strAddExistingSolution As String = "Add Existing Solution"
+    Private Const strAddServer As String = "Add Server"
+    Private Const strChangeDataSource As String = "Change Data Source"
+    Private Const strDisconnectDataSource As String = "Disconnect Data Source"
+    Private Const strEdit As String = "Edit"
+    Private Const strExecute As String = "Execute"
+    Private Const strNewDAXEditor As String = "New DAX Editor"
+    Private Const strNewDashboards As String = "New Dashboard"
+    Private Const strNewFolder As String = "New Folder"
+    Private Const strNewMenu As String = "New"
+    Private Const strNewOlapEditor As String = "New OLAP Editor"
+    Private Const strNewOlapQuery As String = "New OLAP Report"
+    Private Const strNewRankAnalysis As String = "New Rank Analysis"
+    Private Const strNewSegmentationAnalysis As String = "New Segmentation Analysis"
+    Private Const strNewSolution As String = "New Solution"
+    Private Const strNewWindow As String = "New Window"
+    Private Const strRefresh As String = "Refresh"
+    Private Const strRemoveSolution As String = "Remove Solution"
+    Private Const strRename As String = "Rename"
+    Private Const strScanDataSourceObjects As String = "Scan Data Source Objects"
 End Class
