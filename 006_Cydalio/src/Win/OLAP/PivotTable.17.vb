@@ -27,7 +27,7 @@ Partial Public MustInherit Class PivotTable
                 If MyPivotTableStyles.PivotStyles.Count > 0 Then
                     For Each _pivotStyle As PivotStyle In MyPivotTableStyles.PivotStyles
                         ' Check if the saved style is valid
-                        If Not _pivotStyle.Value Is Nothing AndAlso Me.IsValidStyle(CStr(_pivotStyle.Value)) Then
+                        If Not _pivotStyle.Value Is Nothing AndAlso Me.ParsePivotStyleString(CStr(_pivotStyle.Value)) Then
                             ' Get the dimension style
                             Dim _dimensionStyle As PivotStyle = Me.PivotStyles.Item(_pivotStyle.Name)
                             ' Get the grid style

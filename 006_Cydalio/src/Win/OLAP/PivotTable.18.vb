@@ -320,11 +320,11 @@ Namespace Win.OLAP
                 End If
 
                 ' Every measure ends up with a grid style named after it. A non-empty string that
-                ' passes IsValidStyle is restored as it is. Anything else is replaced by a copy of
+                ' passes ParsePivotStyleString is restored as it is. Anything else is replaced by a copy of
                 ' DataStyle, and that copy is written back to the measure, so the next call
                 ' restores it directly.
                 For Each oMeasure In Me.PivotMeasures
-                    If Not String.IsNullOrEmpty(oMeasure.Style) AndAlso Me.IsValidStyle(oMeasure.Style) Then
+                    If Not String.IsNullOrEmpty(oMeasure.Style) AndAlso Me.ParsePivotStyleString(oMeasure.Style) Then
                         oCellStyle = Me.Styles.Add(oMeasure.Name)
                         oCellStyle.ParseString(oMeasure.Style)
                     Else

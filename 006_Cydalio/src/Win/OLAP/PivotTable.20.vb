@@ -260,11 +260,11 @@ Namespace Win.OLAP
                         ' enum path must handle a Nothing result.
                         Case Else
                     End Select
-                ' A measure's style is registered under its UID, not its display name. When no
-                ' style exists under that UID the measure gets DataStyle, so measures without
+                ' A measure's style is registered under its Name. When no
+                ' style exists under that Name the measure gets DataStyle, so measures without
                 ' custom formatting still render as plain data cells.
                 Case GetType(PivotMeasure)
-                    MeasureName = CType(MyStyle, PivotMeasure).UID
+                    MeasureName = CType(MyStyle, PivotMeasure).Name
                     ' The variable o is shared by the measure and string branches. Each branch
                     ' assigns it before testing it, so no value carries over from one call path to
                     ' the other.

@@ -175,8 +175,8 @@ Namespace Win.OLAP
             ' This is also an exact type match, so a type derived from PivotMeasure skips this
             ' block and returns String.Empty.
             If MyStyle.GetType Is GetType(PivotMeasure) Then
-                strMeasureStyleName = CType(MyStyle, PivotMeasure).UniqueName
-                ' The grid style is looked up under the measure's UniqueName, but the caption is
+                strMeasureStyleName = CType(MyStyle, PivotMeasure).Name
+                ' The grid style is looked up under the measure's Name, but the caption is
                 ' returned. When no style is registered under that name, the result is the general
                 ' "Data Cells" name.
                 MyCurrentStyle = Me.Styles(strMeasureStyleName)

@@ -105,12 +105,12 @@ Namespace Win.OLAP
                         oValue = CType(oOlapStyle.SelectSingleNode("Value"), XmlElement)
                         If (oValue IsNot Nothing) AndAlso Not String.IsNullOrEmpty(oValue.InnerText) Then
 
-                            ' Values that fail IsValidStyleValue are skipped, and that property
+                            ' Values that fail ParsePivotStyleString are skipped, and that property
                             ' keeps its reset value.
-                            If Me.IsValidStyleValue(oValue.InnerText) Then
-                                ' The value is passed as a String, and SetPropertyValue receives
+                            If Me.ParsePivotStyleString(oValue.InnerText) Then
+                                ' The value is passed as a String, and SetProperty receives
                                 ' the stored name as it stands.
-                                Me.PivotStyle.SetPropertyValue(oName.InnerText, GetType(String), oValue.InnerText)
+                                Me.PivotStyles.SetProperty(oName.InnerText, GetType(String), oValue.InnerText)
                             End If
 
                         End If
