@@ -89,7 +89,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
                     ' picked one, so cancelling leaves DataSource as Nothing.
                     ConnectionDialog.ShowDialog(Me)
 
-                    BooleanValue = ConnectionDialog.IsAccepted AndAlso Not ConnectionDialog.DataSource Is Nothing
+                    BooleanValue = ConnectionDialog.DialogOk AndAlso Not ConnectionDialog.DataSource Is Nothing
                     If BooleanValue Then
                         DataSource = CType(ConnectionDialog.DataSource, DataSource)
                     End If
@@ -154,7 +154,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
                     ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)
 
-                    BooleanValue = ConnectionDialog.IsAccepted AndAlso Not ConnectionDialog.DataSource Is Nothing
+                    BooleanValue = ConnectionDialog.DialogOk AndAlso Not ConnectionDialog.DataSource Is Nothing
                     If BooleanValue Then
                         DataSource = CType(ConnectionDialog.DataSource, DataSource)
                     End If
@@ -215,7 +215,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
                     ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)
 
-                    BooleanValue = ConnectionDialog.IsAccepted AndAlso Not ConnectionDialog.DataSource Is Nothing
+                    BooleanValue = ConnectionDialog.DialogOk AndAlso Not ConnectionDialog.DataSource Is Nothing
                     If BooleanValue Then
                         DataSource = CType(ConnectionDialog.DataSource, DataSource)
                     End If

@@ -55,7 +55,7 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .Accepted AndAlso Not .SelectedItem Is Nothing Then
+                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
                      myDataSource = CType(.SelectedItem, DataSource)
                   End If
                End With
@@ -151,7 +151,7 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .Accepted AndAlso Not .SelectedItem Is Nothing Then
+                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
                      dataSource = CType(.SelectedItem, DataSource)
                   End If
                End With
@@ -195,7 +195,7 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .Accepted AndAlso Not .SelectedItem Is Nothing Then
+                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
                      dataSource = CType(.SelectedItem, DataSource)
                   End If
                End With

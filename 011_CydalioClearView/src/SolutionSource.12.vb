@@ -193,7 +193,7 @@ Partial Public Class SolutionSource
                                 oApplicationError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.Application, ErrorInfo.ErrorSeverityEnum.Critical, 65535, "DataSource is not valid.", "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: RegisterDatasource()")
                             End If
 
-                            MessageBox.Show(Me, oApplicationError.Message, "Error creating Data Source", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            MessageBox.Show(Me, oApplicationError.Description, "Error creating Data Source", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Return
                         End If
 

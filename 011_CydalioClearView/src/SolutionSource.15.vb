@@ -38,9 +38,9 @@ Partial Public Class SolutionSource
         Dim txtQuery As String = Nothing
         Dim pivotData As Cydalio.Olap.Data.PivotData = Nothing
 
-        If Me.Solutions Is Nothing Then Return Nothing
+        If Me.SolutionClient Is Nothing Then Return Nothing
 
-        If Me.Solutions.Solutions.Count = 0 Then Return Nothing
+        If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         solution = Nothing
 
@@ -53,7 +53,7 @@ Partial Public Class SolutionSource
         End If
 
         If solution Is Nothing Then
-            solution = Me.Solutions.Solutions(0)
+            solution = Me.SolutionClient.Solutions(0)
         End If
 
         If solution Is Nothing Then Return Nothing
@@ -135,9 +135,9 @@ Partial Public Class SolutionSource
 
         If panel Is Nothing Then Return Nothing
 
-        If Me.Solutions Is Nothing Then Return Nothing
+        If Me.SolutionClient Is Nothing Then Return Nothing
 
-        If Me.Solutions.Solutions.Count = 0 Then Return Nothing
+        If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         solution = Nothing
 
@@ -148,7 +148,7 @@ Partial Public Class SolutionSource
         End If
 
         If solution Is Nothing Then
-            solution = Me.Solutions.Solutions(0)
+            solution = Me.SolutionClient.Solutions(0)
         End If
 
         If solution Is Nothing Then Return Nothing

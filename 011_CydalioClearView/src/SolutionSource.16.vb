@@ -23,8 +23,8 @@ Partial Public Class SolutionSource
     ''' </summary>
     Friend Function GetSQLData() As Cydalio.Win.OLAP.SQLData
         Dim d As SQLData = Nothing
-        If Me.Solutions Is Nothing Then Return Nothing
-        If Me.Solutions.Items.Count = 0 Then Return Nothing
+        If Me.SolutionClient Is Nothing Then Return Nothing
+        If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim Solution As Solution = Nothing
         Dim document As IBaseDocument = CType(Me.FormClient.Document, IBaseDocument)
@@ -33,19 +33,19 @@ Partial Public Class SolutionSource
         End If
         ' Falls back to the first solution when the active document has none.
         If Solution Is Nothing Then
-            Solution = Me.Solutions.Items(0)
+            Solution = Me.SolutionClient.Solutions(0)
         End If
 
         If Solution Is Nothing Then Return Nothing
-        If Solution.DataSources Is Nothing Then Return Nothing
+        If Solution.DataSourceClient Is Nothing Then Return Nothing
 
         Dim dataSource As DataSource = Nothing
         ' The picker lists "MSSQL" sources only, and its choice is used only if accepted and
         ' not Nothing.
-        Using dialog As New DialogSelectDataSource(CType(Solution.DataSources, DataSourceClient), Me.FormClient.ImageList, "MSSQL", Me.ColorSchemaName, Me)
+        Using dialog As New DialogSelectDataSource(Solution.DataSourceClient, Me.FormClient.ImageList, "MSSQL", Me.ColorSchemaName, Me)
             dialog.Font = Me.Font
             dialog.ShowDialog(Me)
-            If dialog.Accepted AndAlso dialog.DataSource IsNot Nothing Then
+            If dialog.DialogOk AndAlso dialog.DataSource IsNot Nothing Then
                 dataSource = CType(dialog.DataSource, DataSource)
             End If
         End Using
@@ -85,8 +85,8 @@ Partial Public Class SolutionSource
     ''' </summary>
     Friend Function GetRankTrendData() As RSData
         Dim r As RSData = Nothing
-        If Me.Solutions Is Nothing Then Return Nothing
-        If Me.Solutions.Items.Count = 0 Then Return Nothing
+        If Me.SolutionClient Is Nothing Then Return Nothing
+        If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim solution As Solution = Nothing
         Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.FormClient.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
@@ -94,17 +94,17 @@ Partial Public Class SolutionSource
             solution = CType(document.CurrentSolution, Solution)
         End If
         If solution Is Nothing Then
-            solution = Me.Solutions.Items(0)
+            solution = Me.SolutionClient.Solutions(0)
         End If
 
         If solution Is Nothing Then Return Nothing
-        If solution.DataSources Is Nothing Then Return Nothing
+        If solution.DataSourceClient Is Nothing Then Return Nothing
 
         Dim dataSource As DataSource = Nothing
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSources, DataSourceClient), Me.FormClient.ImageList, "MSOLAP", Me.ColorSchemaName, Me)
+        Using dialog As New DialogSelectDataSource(solution.DataSourceClient, Me.FormClient.ImageList, "MSOLAP", Me.ColorSchemaName, Me)
             dialog.Font = Me.Font
             dialog.ShowDialog(Me)
-            If dialog.Accepted AndAlso dialog.DataSource IsNot Nothing Then
+            If dialog.DialogOk AndAlso dialog.DataSource IsNot Nothing Then
                 dataSource = CType(dialog.DataSource, DataSource)
             End If
         End Using

@@ -167,7 +167,7 @@ Partial Public Class SolutionSource
             MyGroup = New ReportGroupType("Group 1")
             MyReportPanel = New ReportPanelType(QueryTypeEnum.MDX, MyPivotData, "PowerPanel 1", QueryUsageMode.Normal)
 
-            MyGroup.ReportPanels.Add(MyReportPanel)
+            MyGroup.ReportPanelTypes.Add(MyReportPanel)
             MyWorksheet.ReportGroups.Add(MyGroup)
 
             MyWorksheets.Add(MyWorksheet)
@@ -237,7 +237,7 @@ Partial Public Class SolutionSource
             MyGroup = New ReportGroupType("Group 1")
             MyReportPanel = New ReportPanelType(QueryTypeEnum.DAX, MyData, "PowerPanel 1", QueryUsageMode.Normal)
 
-            MyGroup.ReportPanels.Add(MyReportPanel)
+            MyGroup.ReportPanelTypes.Add(MyReportPanel)
             MyWorksheet.ReportGroups.Add(MyGroup)
 
             MyWorksheets.Add(MyWorksheet)

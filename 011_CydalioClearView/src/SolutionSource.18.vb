@@ -60,8 +60,8 @@ Partial Public Class SolutionSource
         Dim MyGroup As New ReportGroupType("Group 1")
         ' Each run builds one sheet holding one group holding one panel, with fixed names.
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.Segmentation, MySegmentation, "PowerPanel 1", QueryUsageMode.Normal)
-        MyGroup.ReportPanels.Add(MyPanel)
-        MySheet.Groups.Add(MyGroup)
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
 
         ' This throws if the active panel does not implement IExecuteDocuments.
@@ -97,13 +97,13 @@ Partial Public Class SolutionSource
             If MySolution Is Nothing Then
                 Return
             End If
-            If MySolution.DataSources Is Nothing Then
+            If MySolution.DataSourceClient Is Nothing Then
                 Return
             End If
-            Using MyDialog As New DialogSelectDataSource(MySolution.DataSources, DefaultPanel.ImageList, "MSOLAP", Me.ColorSchema, Me)
+            Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, DefaultPanel.ImageList, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
-                If MyDialog.IsAccepted AndAlso MyDialog.Result IsNot Nothing Then
+                If MyDialog.DialogOk AndAlso MyDialog.Result IsNot Nothing Then
                     MyDataSource = CType(MyDialog.Result, DataSource)
                 End If
             End Using
@@ -155,8 +155,8 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankAnalysis, MyRankAnalysis, "PowerPanel 1", QueryUsageMode.Normal)
-        MyGroup.ReportPanels.Add(MyPanel)
-        MySheet.Groups.Add(MyGroup)
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
 
         CType(PowerPanel, IExecuteDocuments).Execute(MySheets, True)
@@ -199,8 +199,8 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, Parser, "PowerPanel 1", QueryUsageMode.Normal)
-        MyGroup.ReportPanels.Add(MyPanel)
-        MySheet.Groups.Add(MyGroup)
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
         CType(DefaultPanel, IExecuteDocuments).Execute(MySheets, True)
 
@@ -215,8 +215,8 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, MyDataSource, "PowerPanel 1", QueryUsageMode.Normal)
-        MyGroup.ReportPanels.Add(MyPanel)
-        MySheet.Groups.Add(MyGroup)
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
         CType(DefaultPanel, IExecuteDocuments).Execute(MySheets, True)
     End Sub

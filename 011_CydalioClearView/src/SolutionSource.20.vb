@@ -42,7 +42,7 @@ Partial Public Class SolutionSource
     Dim MyPowerPanel As IPowerPanel
     Dim MySolutionFile As SolutionFile
     ' The status bar serves as the power panel the save dialog works against.
-    MyPowerPanel = Me.StatusBar
+    MyPowerPanel = Me.Caller
     Using MyDialog As New DialogSave(MyPowerPanel, MySolution)
       MyDialog.ShowDialog(CType(MySender, IWin32Window))
       MySolutionFile = MyDialog.SolutionFile
@@ -63,13 +63,13 @@ Partial Public Class SolutionSource
   ''' </summary>
   Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
     Get
-      Return Me.StatusBar.C1SuperTooltip
+      Return Me.Caller.C1SuperTooltip
     End Get
   End Property
 
   Public Property ShowToolTips() As Boolean Implements ISuperToolTip.ShowToolTips
     Get
-      Return Me.StatusBar.ShowToolTips
+      Return Me.Caller.ShowToolTips
     End Get
     Set(ByVal value As Boolean)
     End Set
@@ -77,13 +77,13 @@ Partial Public Class SolutionSource
 
   Public ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum Implements ILicense.License
     Get
-      Return Me.StatusBar.License
+      Return Me.Caller.License
     End Get
   End Property
 
   Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements IColorSchema.ColorSchema
     Get
-      Return Me.StatusBar.ColorSchema
+      Return Me.Caller.ColorSchema
     End Get
     Set(ByVal MyValue As Cydalio.Common.Constants.ColorSchemaEnum)
     End Set
@@ -171,11 +171,11 @@ Partial Public Class SolutionSource
 
     Select Case MyConnectionEnum
       Case ConnectionEnum.Connect
-        Me.StatusBar.SetPanelProgress(SR.Connecting & "..." & MySender.ToString(), True)
+        Me.Caller.SetPanelProgress(SR.Connecting & "..." & MySender.ToString(), True)
       ' Finished or steady states hide the progress indicator; busy states below show it with the
       ' server's name appended.
       Case ConnectionEnum.Connected, ConnectionEnum.Disconnected, ConnectionEnum.Changed, ConnectionEnum.Loaded, ConnectionEnum.Ready
-        Me.StatusBar.SetPanelProgress("", False)
+        Me.Caller.SetPanelProgress("", False)
       Case ConnectionEnum.Error
         ' An error with no data shows nothing and leaves the progress panel as it was.
         If MyData Is Nothing Then
@@ -193,16 +193,16 @@ Partial Public Class SolutionSource
         Catch MyException As Exception
         End Try
       Case ConnectionEnum.Disconnect
-        Me.StatusBar.SetPanelProgress(SR.Disconnecting & "..." & MySender.ToString(), True)
+        Me.Caller.SetPanelProgress(SR.Disconnecting & "..." & MySender.ToString(), True)
       Case ConnectionEnum.Changing
-        Me.StatusBar.SetPanelProgress(SR.ApplyingChanges & "..." & MySender.ToString(), True)
+        Me.Caller.SetPanelProgress(SR.ApplyingChanges & "..." & MySender.ToString(), True)
       Case ConnectionEnum.Loading
-        Me.StatusBar.SetPanelProgress(SR.Loading & "..." & MySender.ToString(), True)
+        Me.Caller.SetPanelProgress(SR.Loading & "..." & MySender.ToString(), True)
       Case ConnectionEnum.Searching
         ' Searching is shown without a server name.
-        Me.StatusBar.SetPanelProgress(SR.Searching & "...", True)
+        Me.Caller.SetPanelProgress(SR.Searching & "...", True)
       Case Else
-        Me.StatusBar.SetPanelProgress("", False)
+        Me.Caller.SetPanelProgress("", False)
     End Select
 
   End Sub
@@ -224,8 +224,8 @@ Partial Public Class SolutionSource
       ElseIf Me.DataSourceFolder.Solutions IsNot Nothing AndAlso Me.DataSourceFolder.Solutions.Count > 0 Then
         For Each MySolution As Solution In Me.DataSourceFolder.Solutions
           ' Solutions with no data source collection or no items are skipped.
-          If Not (MySolution.DataSources Is Nothing OrElse MySolution.DataSources.Items.Count <= 0) Then
-            For Each MyFileData In MySolution.DataSources.Items
+          If Not (MySolution.DataSourceClient Is Nothing OrElse MySolution.DataSourceClient.DataSources.Count <= 0) Then
+            For Each MyFileData In MySolution.DataSourceClient.DataSources
               ' The provider comparison ignores case, and the first match ends the search.
               If UCase(MyFileData.Provider).Equals(UCase("MSOLAP")) Then
                 MyOlap = True

@@ -145,7 +145,7 @@ Partial Public Class SolutionSource
                     End If
 
                     MessageBox.Show(Me, _
-                                    resultError.Message, _
+                                    resultError.Description, _
                                     "Error deleting Data Source", _
                                     MessageBoxButtons.OK, _
                                     MessageBoxIcon.Hand)
@@ -188,7 +188,7 @@ Partial Public Class SolutionSource
                     End If
 
                     MessageBox.Show(Me, _
-                                    tmpError.Message, _
+                                    tmpError.Description, _
                                     "Error removing solution", _
                                     MessageBoxButtons.OK, _
                                     MessageBoxIcon.Hand)

@@ -53,13 +53,13 @@ Partial Public Class SolutionSource
             Return Nothing
         End If
 
-        If rootSolution.DataSources Is Nothing Then
+        If rootSolution.DataSourceClient Is Nothing Then
             Return Nothing
         End If
 
         Dim selectedSource As DataSource = Nothing
 
-        Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSources, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
+        Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
         ' The Finally closes the dialog even if Open or ShowDialog throws.
         Try
             selectDataSource.Open(PeldaRio)
@@ -225,11 +225,11 @@ Partial Public Class SolutionSource
                     Exit Sub
                 End If
 
-                If rootSolution.DataSources Is Nothing Then
+                If rootSolution.DataSourceClient Is Nothing Then
                     Exit Sub
                 End If
 
-                Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSources, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
+                Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
                 Try
                     selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
