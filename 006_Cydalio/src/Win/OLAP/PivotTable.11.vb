@@ -105,21 +105,21 @@ Namespace Win.OLAP
     Protected Sub OnPropertyChanged(ByRef MySender As PivotTable, ByVal MyProperty As PivotTableEvents, ByRef MyData As Object)
       'query statistics
       Select Case MyProperty
-        Case PivotTableEvents.ParseStarted
+        Case PivotTableEvents.AnalysingQuery
           ' Statistics are reset at the start of each parse, so the timings always describe the
           ' latest query.
           Me.ResetStatistics()
           mvarParseTime = Now.Ticks
-        Case PivotTableEvents.ParseCompleted
+        Case PivotTableEvents.AnalyzedQuery
           ' Ticks are 100-nanosecond units, so dividing the elapsed ticks by 10,000,000 gives
           ' seconds. For example, 25,000,000 ticks is 2.5 s. The field holds the start ticks until
           ' this line turns it into the elapsed time.
           mvarParseTime = (Now.Ticks - mvarParseTime) / 10000000.0
-        Case PivotTableEvents.ExecutionStarted
+        Case PivotTableEvents.ExecutingQuery
           mvarExecutionTime = Now.Ticks
-        Case PivotTableEvents.DisplayStarted
+        Case PivotTableEvents.DisplayingCellset
           mvarDisplayTime = Now.Ticks
-        Case PivotTableEvents.DisplayCompleted
+        Case PivotTableEvents.DisplayedCellset
           mvarDisplayTime = (Now.Ticks - mvarDisplayTime) / 10000000.0
         Case PivotTableEvents.ExecutionCompleted
           mvarExecutionTime = (Now.Ticks - mvarExecutionTime) / 10000000.0
@@ -127,7 +127,7 @@ Namespace Win.OLAP
 
       'graphs and history
       Select Case MyProperty
-        Case PivotTableEvents.DisplayCompleted
+        Case PivotTableEvents.DisplayedCellset
           Dim HasGraphs As Boolean = False
           ' Open charts are redrawn after each display, and both chart kinds are closed when none
           ' remain.

@@ -27,7 +27,7 @@ Namespace Win.OLAP
                 For Each MyHierarchy In MyHierarchies
                     'look for the member in the filter list
                     For Each MyFilter As Cydalio.Olap.Data.PivotFilter In PivotFilters
-                        If (String.Equals(MyFilter.Hierarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
+                        If (String.Equals(MyFilter.Heirarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
                             'the hierarchy has to be on the same server, database and cube
                             If String.Equals(MyHierarchy.Server.Name.ToUpper, Me.PivotData.Cube.Server.Name.ToUpper) Then
                                 If String.Equals(MyHierarchy.Database.Name.ToUpper, Me.PivotData.Cube.Database.Name.ToUpper) Then
@@ -106,7 +106,7 @@ Namespace Win.OLAP
                 For Each MyHierarchy In MyHierarchies
                     'look for the member in the filter list
                     For Each MyFilter As Cydalio.Olap.Data.PivotFilter In PivotFilters
-                        If (String.Equals(MyFilter.Hierarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
+                        If (String.Equals(MyFilter.Heirarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
                             'the hierarchy has to be on the same server, database and cube
                             If String.Equals(MyHierarchy.Server.Name.ToUpper, Me.PivotData.Cube.Server.Name.ToUpper) Then
                                 If String.Equals(MyHierarchy.Database.Name.ToUpper, Me.PivotData.Cube.Database.Name.ToUpper) Then

@@ -189,7 +189,7 @@ Partial Public MustInherit Class PivotTable
         OlapConnection.RefreshDimensions()
 
         For Each wDimension In OlapConnection.Cube.Dimensions
-            wProceed = wDimension.IsMeasure
+            wProceed = wDimension.IsMeasureDimension
             If wProceed Then
                 wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, ImageListMisc.Images(52))
                 ' In VB, a Nothing description compares equal to "", so it gets no tooltip and
@@ -203,7 +203,7 @@ Partial Public MustInherit Class PivotTable
                 wImageIndex = 50
                 ' The first matching flag wins. A dimension that matches none keeps image 50.
                 Select Case True
-                    Case wDimension.IsStandard
+                    Case wDimension.IsStandardDimension
                         wImageIndex = 50
                     Case wDimension.IsTime
                         wImageIndex = 51

@@ -66,7 +66,7 @@ Namespace Win.OLAP
             AddLevels(Item)
           End If
         Next
-      ElseIf Not MyDimension.IsMeasure Then
+      ElseIf Not MyDimension.IsMeasureDimension Then
         ' A dimension without hierarchies gets its levels directly on its own menu, and measures
         ' get none.
         AddLevels(MyMenu)

@@ -65,7 +65,7 @@ Namespace Win.OLAP
                     MyHierarchy = DirectCast(MyDataObject, Measure).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(PivotFilter)
-                    MyHierarchy = DirectCast(MyDataObject, PivotFilter).Hierarchy
+                    MyHierarchy = DirectCast(MyDataObject, PivotFilter).Heirarchy
 
                 Case MyDataObject.GetType() Is GetType(CalculatedMember)
                     MyHierarchy = DirectCast(MyDataObject, CalculatedMember).Hierarchy
