@@ -82,7 +82,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 ' The folder's DataSourceClient is handed to the dialog, and "MSOLAP" restricts
                 ' the choice to the OLAP provider.
-                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Project.SolutionIcons, "MSOLAP", Me.ColorSchema, Me)
+                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
                     ConnectionDialog.ShowProviderList(Me.Project)
                     ' The dialog is modal. The source is read only when the user accepted and
@@ -149,7 +149,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 DataSourceClient = CType(Folder.DataSourceClient, Cydalio.Solutions.DataSourceClient)
 
-                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Project.SolutionIcons, "MSOLAP", Me.ColorSchema, Me)
+                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
                     ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)
@@ -210,7 +210,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
                 ' sources.
                 DataSourceClient = CType(Folder.DataSourceClient, DataSourceClient)
 
-                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Project.SolutionIcons, "MSOLAP", Me.ColorSchema, Me)
+                ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
                     ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)

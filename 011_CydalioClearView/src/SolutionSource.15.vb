@@ -46,7 +46,7 @@ Partial Public Class SolutionSource
 
         ' The solution of the document bound to the tree comes first; without one, the first
         ' loaded solution is used.
-        source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
+        source = CType(Me.Caller.CurrentDocument, IBaseDocument)
 
         If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
             solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
@@ -62,7 +62,7 @@ Partial Public Class SolutionSource
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.SolutionSourceTreeView1.ImageList, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 
@@ -77,7 +77,7 @@ Partial Public Class SolutionSource
 
         ' The panel is checked only after the data source dialog, so the user can pick a
         ' source and still get Nothing.
-        panel = CType(GetActivePanel(), IPowerPanel)
+        panel = CType(Me.Caller, IPowerPanel)
 
         If panel Is Nothing Then Return Nothing
 
@@ -131,7 +131,7 @@ Partial Public Class SolutionSource
 
         ' Unlike GetPivotData, the panel is checked first, so no dialog opens without an
         ' active panel.
-        panel = CType(GetActivePanel(), IPowerPanel)
+        panel = CType(Me.Caller, IPowerPanel)
 
         If panel Is Nothing Then Return Nothing
 
@@ -141,7 +141,7 @@ Partial Public Class SolutionSource
 
         solution = Nothing
 
-        source = CType(Me.SolutionSourceTreeView1.DataSource, IBaseDocument)
+        source = CType(Me.Caller.CurrentDocument, IBaseDocument)
 
         If Not source Is Nothing AndAlso Not source.CurrentSolution Is Nothing Then
             solution = CType(source.CurrentSolution, Cydalio.Solutions.Solution)
@@ -157,7 +157,7 @@ Partial Public Class SolutionSource
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.SolutionSourceTreeView1.ImageList, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 

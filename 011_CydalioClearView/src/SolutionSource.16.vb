@@ -27,7 +27,7 @@ Partial Public Class SolutionSource
         If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim Solution As Solution = Nothing
-        Dim document As IBaseDocument = CType(Me.FormClient.Document, IBaseDocument)
+        Dim document As IBaseDocument = CType(Me.Caller.CurrentDocument, IBaseDocument)
         If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
             Solution = CType(document.CurrentSolution, Solution)
         End If
@@ -42,7 +42,7 @@ Partial Public Class SolutionSource
         Dim dataSource As DataSource = Nothing
         ' The picker lists "MSSQL" sources only, and its choice is used only if accepted and
         ' not Nothing.
-        Using dialog As New DialogSelectDataSource(Solution.DataSourceClient, Me.FormClient.ImageList, "MSSQL", Me.ColorSchemaName, Me)
+        Using dialog As New DialogSelectDataSource(Solution.DataSourceClient, Me.Caller.ImageList16, "MSSQL", Me.ColorSchema, Me)
             dialog.Font = Me.Font
             dialog.ShowDialog(Me)
             If dialog.DialogOk AndAlso dialog.DataSource IsNot Nothing Then
@@ -52,7 +52,7 @@ Partial Public Class SolutionSource
 
         If dataSource Is Nothing Then Return Nothing
 
-        Dim panel As IPowerPanel = GetActivePanel()
+        Dim panel As IPowerPanel = Me.Caller
         If panel Is Nothing Then Return Nothing
 
         Dim text As String = String.Empty
@@ -89,7 +89,7 @@ Partial Public Class SolutionSource
         If Me.SolutionClient.Solutions.Count = 0 Then Return Nothing
 
         Dim solution As Solution = Nothing
-        Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.FormClient.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
+        Dim document As Cydalio.Win.OLAP.Source.IBaseDocument = CType(Me.Caller.CurrentDocument, Cydalio.Win.OLAP.Source.IBaseDocument)
         If document IsNot Nothing AndAlso document.CurrentSolution IsNot Nothing Then
             solution = CType(document.CurrentSolution, Solution)
         End If
@@ -101,7 +101,7 @@ Partial Public Class SolutionSource
         If solution.DataSourceClient Is Nothing Then Return Nothing
 
         Dim dataSource As DataSource = Nothing
-        Using dialog As New DialogSelectDataSource(solution.DataSourceClient, Me.FormClient.ImageList, "MSOLAP", Me.ColorSchemaName, Me)
+        Using dialog As New DialogSelectDataSource(solution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.Font = Me.Font
             dialog.ShowDialog(Me)
             If dialog.DialogOk AndAlso dialog.DataSource IsNot Nothing Then
@@ -118,7 +118,7 @@ Partial Public Class SolutionSource
         If cubeList.Measures Is Nothing Then Return Nothing
         If cubeList.Measures.Count <= 0 Then Return Nothing
 
-        Dim panel As IPowerPanel = GetActivePanel()
+        Dim panel As IPowerPanel = Me.Caller
         If panel Is Nothing Then Return Nothing
 
         Dim data As RSData = Nothing

@@ -64,7 +64,7 @@ Partial Public Class SolutionSource
         MyVisible = Me.SolutionClient.Item.Count > 1
 
         If MyVisible Then
-            MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchemaEnum, Me)
+            MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
                 MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
@@ -85,7 +85,7 @@ Partial Public Class SolutionSource
             If MySolution Is Nothing Then Exit Sub
             If MySolution.DataSourceClient Is Nothing Then Exit Sub
 
-            MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchemaEnum, Me)
+            MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
                 MyDialogSelectSolution.InitPanels(Me.DataSourceClient)
@@ -273,7 +273,7 @@ Partial Public Class SolutionSource
         MyVisible = Me.SolutionClient.Item.Count > 1
 
         If MyVisible Then
-            MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchemaEnum, Me)
+            MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
                 MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
@@ -292,7 +292,7 @@ Partial Public Class SolutionSource
             If MySolution Is Nothing Then Exit Sub
             If MySolution.DataSourceClient Is Nothing Then Exit Sub
 
-            MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchemaEnum, Me)
+            MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
                 MyDialogSelectSolution.InitPanels(Me.DataSourceClient)

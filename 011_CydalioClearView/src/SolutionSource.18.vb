@@ -85,7 +85,7 @@ Partial Public Class SolutionSource
         ' With several solutions, the picker lists sources across all of them. With exactly
         ' one, it lists only that solution's sources.
         If SolutionClient.Solutions.Count > 1 Then
-            Using MyDialog As New DialogSelectAllDataSource(SolutionClient, DefaultPanel.ImageList, "MSOLAP", Me.ColorSchema, Me)
+            Using MyDialog As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.IsAccepted AndAlso MyDialog.Result IsNot Nothing Then
@@ -100,7 +100,7 @@ Partial Public Class SolutionSource
             If MySolution.DataSourceClient Is Nothing Then
                 Return
             End If
-            Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, DefaultPanel.ImageList, "MSOLAP", Me.ColorSchema, Me)
+            Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.DialogOk AndAlso MyDialog.Result IsNot Nothing Then

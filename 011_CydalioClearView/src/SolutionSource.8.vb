@@ -50,7 +50,7 @@ Partial Public Class SolutionSource
 
         objnew = Nothing
 
-        Using objfrm As New DialogFolder(Me.Explorer.FindForm, objfld.Path)
+        Using objfrm As New DialogFolder(Me.FindForm, objfld.Path)
 
             objfrm.ShowDialog(Me)
 
@@ -134,7 +134,7 @@ Partial Public Class SolutionSource
 
                 objsrc = mvarSelectedNode.Tag
 
-                Using objfrm As New DialogCubeConnection(objsrc, Me.Explorer.ImageList, Me.Font)
+                Using objfrm As New DialogCubeConnection(objsrc, Me.Caller.ImageList16, Me.Font)
 
                     objfrm.ShowDialog(Me)
 
@@ -162,7 +162,7 @@ Partial Public Class SolutionSource
 
                 blnadd = False
 
-                Using objdlg As New DialogCubeConnection(objnew, Me.Explorer.ImageList, Me.Font)
+                Using objdlg As New DialogCubeConnection(objnew, Me.Caller.ImageList16, Me.Font)
 
                     objdlg.ShowDialog(Me)
 
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
 
                 objsrc = mvarSelectedNode.Tag
 
-                Using objfrm As New Win.Connection.FormSQLConnection(objsrc, Me.Explorer.ImageList, Me.Font)
+                Using objfrm As New Win.Connection.FormSQLConnection(objsrc, Me.Caller.ImageList16, Me.Font)
 
                     objfrm.ShowDialog(Me)
 
@@ -237,7 +237,7 @@ Partial Public Class SolutionSource
 
                 blnadd = False
 
-                Using objsrv As New Win.Connection.FormSQLConnection(objnew, Me.Explorer.ImageList, Me.Font)
+                Using objsrv As New Win.Connection.FormSQLConnection(objnew, Me.Caller.ImageList16, Me.Font)
 
                     objsrv.ShowDialog(Me)
 

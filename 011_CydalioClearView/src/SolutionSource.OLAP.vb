@@ -40,7 +40,7 @@ Partial Public Class SolutionSource
         Dim rootSolution As Solution = Nothing
 
         ' The active document's solution takes priority; the first solution is only the fallback.
-        Dim activeDocument As IBaseDocument = Workspace.ActiveDocument
+        Dim activeDocument As IBaseDocument = Me.Caller.CurrentDocument
         If activeDocument IsNot Nothing AndAlso activeDocument.CurrentSolution IsNot Nothing Then
             rootSolution = activeDocument.CurrentSolution
         End If
@@ -59,7 +59,7 @@ Partial Public Class SolutionSource
 
         Dim selectedSource As DataSource = Nothing
 
-        Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
+        Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
         ' The Finally closes the dialog even if Open or ShowDialog throws.
         Try
             selectDataSource.Open(PeldaRio)
@@ -172,7 +172,7 @@ Partial Public Class SolutionSource
             ' succeeds.
             selectedDataSource = mvarSelectedNode.Tag
 
-            Dim dataSourceConnection As New DialogCubeConnection(selectedDataSource, Workspace.ColorsImage, ColorSchema)
+            Dim dataSourceConnection As New DialogCubeConnection(selectedDataSource, Me.Caller.ImageList16, ColorSchema)
 
             Try
                 dataSourceConnection.ShowDialog(Me)
@@ -204,7 +204,7 @@ Partial Public Class SolutionSource
             ' only the first solution's sources are offered.
             If SolutionClient.Solutions.Count > 1 Then
 
-                Dim selectDataSource As New DialogSelectAllDataSource(SolutionClient, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
+                Dim selectDataSource As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
                 Try
                     selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
@@ -229,7 +229,7 @@ Partial Public Class SolutionSource
                     Exit Sub
                 End If
 
-                Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Workspace.ColorsImage, "MSOLAP", ColorSchema, Me)
+                Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
                 Try
                     selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
