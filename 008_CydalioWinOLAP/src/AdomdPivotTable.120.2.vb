@@ -36,7 +36,7 @@ Partial Public Class AdomdPivotTable
 
             ' Row-axis orders are checked before column-axis orders, and the first match
             ' returns True.
-            For Each Current In Me.ParserBuilder.RowAxis.OrderCollection
+            For Each Current In Me.ParserBuilder.RowParser.OrderCollection
                 If Current.IsOrderFunction Then
                     CurrentCell = Me.GetCellRange(MyRow, MyColumn).UserData
 
@@ -87,7 +87,7 @@ Partial Public Class AdomdPivotTable
             Next
 
             ' The column axis gets the same checks as the row axis.
-            For Each Current1 In Me.ParserBuilder.ColumnAxis.OrderCollection
+            For Each Current1 In Me.ParserBuilder.ColumnParser.OrderCollection
                 If Current1.IsOrderFunction Then
                     CurrentCell1 = Me.GetCellRange(MyRow, MyColumn).UserData
 
@@ -193,9 +193,9 @@ Partial Public Class AdomdPivotTable
         ' Nothing, and the handler exits below.
         Select Case AxisIndex
             Case PivotAxisIndex.Row
-                Hierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies.GetParserHierarchyByName(CurrentPivotMember.Level.Hierarchy.UniqueName), ParserHierarchy)
+                Hierarchy = CType(Me.ParserBuilder.RowParser.ParserHierarchies.GetParserHierarchyByName(CurrentPivotMember.Level.Hierarchy.UniqueName), ParserHierarchy)
             Case PivotAxisIndex.Column
-                Hierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies.GetParserHierarchyByName(CurrentPivotMember.Level.Hierarchy.UniqueName), ParserHierarchy)
+                Hierarchy = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies.GetParserHierarchyByName(CurrentPivotMember.Level.Hierarchy.UniqueName), ParserHierarchy)
         End Select
 
         If Hierarchy Is Nothing Then
@@ -212,10 +212,10 @@ Partial Public Class AdomdPivotTable
                 Case PivotAxisIndex.Column
                     ' Member properties are switched off after the members are cleared, so the
                     ' rebuilt query reflects both changes.
-                    Me.ParserBuilder.ColumnAxis.SetMemberProperties(AxisIndex, False)
+                    Me.ParserBuilder.ColumnParser.SetMemberProperties(AxisIndex, False)
                     strCommand = mvarParserBuilder.BuildQuery
                 Case PivotAxisIndex.Row
-                    Me.ParserBuilder.RowAxis.SetMemberProperties(AxisIndex, False)
+                    Me.ParserBuilder.RowParser.SetMemberProperties(AxisIndex, False)
                     strCommand = mvarParserBuilder.BuildQuery
             End Select
 

@@ -92,15 +92,15 @@ Partial Public Class AdomdPivotTable
                                 ' Hierarchies are looked up by the parent hierarchy's Name. A
                                 ' name missing from the builder leaves mvarCalcMembers
                                 ' Nothing, so no edit entries appear.
-                                mvarParserHierarchy = CType(mvarParserBuilder.Columns.Hierarchies.Item(mvarParentHierarchy.Name), ParserHierarchy)
+                                mvarParserHierarchy = CType(mvarParserBuilder.ColumnParser.ParserHierarchies.Item(mvarParentHierarchy.Name), ParserHierarchy)
                                 If mvarParserHierarchy IsNot Nothing Then
-                                    mvarCalcMembers = CType(mvarParserBuilder.Columns.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
+                                    mvarCalcMembers = CType(mvarParserBuilder.ColumnParser.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
                                 End If
 
                             Case PivotAxisIndex.AxisIndexRow
-                                mvarParserHierarchy = CType(mvarParserBuilder.Rows.Hierarchies.Item(mvarParentHierarchy.Name), ParserHierarchy)
+                                mvarParserHierarchy = CType(mvarParserBuilder.RowParser.ParserHierarchies.Item(mvarParentHierarchy.Name), ParserHierarchy)
                                 If mvarParserHierarchy IsNot Nothing Then
-                                    mvarCalcMembers = CType(mvarParserBuilder.Rows.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
+                                    mvarCalcMembers = CType(mvarParserBuilder.RowParser.CalculatedMembers(mvarParserHierarchy), Connectors.Olap.CalculatedMembers)
                                 End If
                         End Select
                     End If

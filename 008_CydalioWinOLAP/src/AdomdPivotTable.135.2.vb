@@ -176,7 +176,7 @@ Partial Public Class AdomdPivotTable
 
         ' The columns axis is checked first. The rows axis is only searched when the columns
         ' axis gives no parser hierarchy.
-        mParserHierarchy = CType(mvarParserBuilder.ColumnsAxis.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+        mParserHierarchy = CType(mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
 
         If mParserHierarchy IsNot Nothing Then
             If mParserHierarchy.DisplayMode <> MyMode Then
@@ -192,7 +192,7 @@ Partial Public Class AdomdPivotTable
                 Next
             End If
         Else
-            mParserHierarchy = CType(mvarParserBuilder.RowsAxis.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+            mParserHierarchy = CType(mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
         End If
 
         If mParserHierarchy IsNot Nothing Then

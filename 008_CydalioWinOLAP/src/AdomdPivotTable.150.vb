@@ -50,16 +50,16 @@ Partial Public Class AdomdPivotTable
         h = Nothing
         Select Case CInt(axis)
             Case 0
-                h = CType(Me.ParserBuilder.Rows.Hierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
+                h = CType(Me.ParserBuilder.RowParser.ParserHierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
                 ' The order matters. SetMembers must come before Update, and Update before Build,
                 ' or the built query keeps the old members.
-                Me.ParserBuilder.Rows.SetMembers(hinsert, sobjmToAdd)
-                Me.ParserBuilder.Rows.Update(axis, False)
+                Me.ParserBuilder.RowParser.SetMembers(hinsert, sobjmToAdd)
+                Me.ParserBuilder.RowParser.Update(axis, False)
                 mql = mvarParserBuilder.Build
             Case 1
-                h = CType(Me.ParserBuilder.Columns.Hierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
-                Me.ParserBuilder.Columns.SetMembers(hinsert, sobjmToAdd)
-                Me.ParserBuilder.Columns.Update(axis, False)
+                h = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies(hinsert.Caption), OlapParser.ParserHierarchy)
+                Me.ParserBuilder.ColumnParser.SetMembers(hinsert, sobjmToAdd)
+                Me.ParserBuilder.ColumnParser.Update(axis, False)
                 mql = mvarParserBuilder.Build
         End Select
         If Not String.IsNullOrEmpty(mql) Then

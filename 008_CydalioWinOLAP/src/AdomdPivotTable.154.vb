@@ -194,8 +194,8 @@ Partial Public Class AdomdPivotTable
                             PAxis1 = PivotAxisIndex.None
                             PAxis1 = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis1 = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' Only Replace takes the destination off the axis. A member destination,
@@ -207,22 +207,22 @@ Partial Public Class AdomdPivotTable
                             ' from Me.Cube, because the slicer item is built as a ParserObject
                             ' from a PivotMember.
                             vPivotMember1 = New PivotMember(vMember1.UniqueName, vMember1.Caption, PivotAxisIndex.Columns, AdomdHelper.GetParentLevel(Me.Cube, vMember1))
-                            Me.ParserBuilder.SlicerAxis.Items.Add(New ParserObject(vPivotMember1))
-                            Me.ParserBuilder.SlicerAxis.Update(True)
+                            Me.ParserBuilder.FilterParser.Items.Add(New ParserObject(vPivotMember1))
+                            Me.ParserBuilder.FilterParser.Update(True)
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
-                            Me.ParserBuilder.SlicerAxis.Items.Add(New ParserObject(CType(PivotObj.Destination, PivotMember)))
-                            Me.ParserBuilder.SlicerAxis.Update(True)
+                            Me.ParserBuilder.FilterParser.Items.Add(New ParserObject(CType(PivotObj.Destination, PivotMember)))
+                            Me.ParserBuilder.FilterParser.Update(True)
                         End If
                         ' A non-empty PScripts was filled by the whole-hierarchy case above and
                         ' replaces the destination hierarchy as a list. Otherwise the single
                         ' source script replaces it.
                         If PScripts.Count > 0 Then
-                            Me.ParserBuilder.ColumnsAxis.ReplaceHierarchy(dObj, PScripts)
+                            Me.ParserBuilder.ColumnParser.ReplaceHierarchy(dObj, PScripts)
                         Else
-                            Me.ParserBuilder.ColumnsAxis.ReplaceHierarchy(dObj, vScript)
+                            Me.ParserBuilder.ColumnParser.ReplaceHierarchy(dObj, vScript)
                         End If
                         ' The script is read only after the axis has been changed and updated.
-                        Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                        Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                         strMDX = mvarParserBuilder.Script
                     Case PivotAxisIndex.Rows
                         If Me.PivotQuery.Axes Is Nothing Then Exit Select
@@ -259,8 +259,8 @@ Partial Public Class AdomdPivotTable
                             PAxis = PivotAxisIndex.None
                             PAxis = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' The displaced member destination moves to the slicer; a Hierarchy
@@ -268,18 +268,18 @@ Partial Public Class AdomdPivotTable
                         If PivotObj.Destination.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                             vMember = CType(PivotObj.Destination, Microsoft.AnalysisServices.AdomdClient.Member)
                             vPivotMember = New PivotMember(vMember.UniqueName, vMember.Caption, PivotAxisIndex.Rows, AdomdHelper.GetParentLevel(Me.Cube, vMember))
-                            Me.ParserBuilder.SlicerAxis.Items.Add(New ParserObject(vPivotMember))
-                            Me.ParserBuilder.SlicerAxis.Update(True)
+                            Me.ParserBuilder.FilterParser.Items.Add(New ParserObject(vPivotMember))
+                            Me.ParserBuilder.FilterParser.Update(True)
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
-                            Me.ParserBuilder.SlicerAxis.Items.Add(New ParserObject(CType(PivotObj.Destination, PivotMember)))
-                            Me.ParserBuilder.SlicerAxis.Update(True)
+                            Me.ParserBuilder.FilterParser.Items.Add(New ParserObject(CType(PivotObj.Destination, PivotMember)))
+                            Me.ParserBuilder.FilterParser.Update(True)
                         End If
                         If PScript.Count > 0 Then
-                            Me.ParserBuilder.RowsAxis.ReplaceHierarchy(dObj, PScript)
+                            Me.ParserBuilder.RowParser.ReplaceHierarchy(dObj, PScript)
                         Else
-                            Me.ParserBuilder.RowsAxis.ReplaceHierarchy(dObj, AScript)
+                            Me.ParserBuilder.RowParser.ReplaceHierarchy(dObj, AScript)
                         End If
-                        Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                        Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                         strMDX = mvarParserBuilder.Script
                 End Select
             Case PivotDragObject.OperationEnum.InsertAfter
@@ -312,8 +312,8 @@ Partial Public Class AdomdPivotTable
                             PAxis5 = PivotAxisIndex.None
                             PAxis5 = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis5 = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' InsertAfter passes True and InsertBefore passes False. The destination
@@ -322,30 +322,30 @@ Partial Public Class AdomdPivotTable
                         ' runs and sets strMDX.
                         If PivotObj.Destination.GetType Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then
                             If PScripts5.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertHierarchy(dObj, PScripts5, True)
+                                Me.ParserBuilder.ColumnParser.InsertHierarchy(dObj, PScripts5, True)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertHierarchy(dObj, vScript5, True)
+                                Me.ParserBuilder.ColumnParser.InsertHierarchy(dObj, vScript5, True)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                             vMember3 = CType(PivotObj.Destination, Microsoft.AnalysisServices.AdomdClient.Member)
                             vPivotMember3 = New PivotMember(vMember3.UniqueName, vMember3.Caption, PivotAxisIndex.Columns, AdomdHelper.GetParentLevel(Me.Cube, vMember3))
                             If PScripts5.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember3), PScripts5, True)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vPivotMember3), PScripts5, True)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember3), vScript5, True)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vPivotMember3), vScript5, True)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
                             vDestMember3 = CType(PivotObj.Destination, PivotMember)
                             If PScripts5.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vDestMember3), PScripts5, True)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vDestMember3), PScripts5, True)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vDestMember3), vScript5, True)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vDestMember3), vScript5, True)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         End If
                     Case PivotAxisIndex.Rows
@@ -376,38 +376,38 @@ Partial Public Class AdomdPivotTable
                             PAxis4 = PivotAxisIndex.None
                             PAxis4 = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis4 = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' True inserts after the destination, which stays on rows; nothing goes to
                         ' the slicer.
                         If PivotObj.Destination.GetType Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then
                             If PScripts4.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertHierarchy(dObj, PScripts4, True)
+                                Me.ParserBuilder.RowParser.InsertHierarchy(dObj, PScripts4, True)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertHierarchy(dObj, vScript4, True)
+                                Me.ParserBuilder.RowParser.InsertHierarchy(dObj, vScript4, True)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                             vMember5 = CType(PivotObj.Destination, Microsoft.AnalysisServices.AdomdClient.Member)
                             vPivotMember5 = New PivotMember(vMember5.UniqueName, vMember5.Caption, PivotAxisIndex.Rows, AdomdHelper.GetParentLevel(Me.Cube, vMember5))
                             If PScripts4.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember5), PScripts4, True)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vPivotMember5), PScripts4, True)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember5), vScript4, True)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vPivotMember5), vScript4, True)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
                             vDestMember5 = CType(PivotObj.Destination, PivotMember)
                             If PScripts4.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vDestMember5), PScripts4, True)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vDestMember5), PScripts4, True)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vDestMember5), vScript4, True)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vDestMember5), vScript4, True)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         End If
                 End Select
@@ -441,38 +441,38 @@ Partial Public Class AdomdPivotTable
                             PAxis3 = PivotAxisIndex.None
                             PAxis3 = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis3 = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' As in InsertAfter, but False inserts before the destination. One of the
                         ' three branches always runs because dObj was resolved.
                         If PivotObj.Destination.GetType Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then
                             If PScripts2.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertHierarchy(dObj, PScripts2, False)
+                                Me.ParserBuilder.ColumnParser.InsertHierarchy(dObj, PScripts2, False)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertHierarchy(dObj, vScript2, False)
+                                Me.ParserBuilder.ColumnParser.InsertHierarchy(dObj, vScript2, False)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                             vMember4 = CType(PivotObj.Destination, Microsoft.AnalysisServices.AdomdClient.Member)
                             vPivotMember4 = New PivotMember(vMember4.UniqueName, vMember4.Caption, PivotAxisIndex.Columns, AdomdHelper.GetParentLevel(Me.Cube, vMember4))
                             If PScripts2.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember4), PScripts2, False)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vPivotMember4), PScripts2, False)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember4), vScript2, False)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vPivotMember4), vScript2, False)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
                             vDestMember4 = CType(PivotObj.Destination, PivotMember)
                             If PScripts2.Count > 0 Then
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vDestMember4), PScripts2, False)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vDestMember4), PScripts2, False)
                             Else
-                                Me.ParserBuilder.ColumnsAxis.InsertAtMember(dObj, New ParserObject(vDestMember4), vScript2, False)
+                                Me.ParserBuilder.ColumnParser.InsertAtMember(dObj, New ParserObject(vDestMember4), vScript2, False)
                             End If
-                            Me.ParserBuilder.ColumnsAxis.UpdateAxis(PivotAxisIndex.Columns, False)
+                            Me.ParserBuilder.ColumnParser.UpdateAxis(PivotAxisIndex.Columns, False)
                             strMDX = mvarParserBuilder.Script
                         End If
                     Case PivotAxisIndex.Rows
@@ -503,37 +503,37 @@ Partial Public Class AdomdPivotTable
                             PAxis2 = PivotAxisIndex.None
                             PAxis2 = Me.ParserBuilder.GetHierarchyAxis(nCube)
                             If PAxis2 = PivotAxisIndex.Slicer Then
-                                Me.ParserBuilder.SlicerAxis.RemoveHierarchy(nCube)
-                                Me.ParserBuilder.SlicerAxis.Update(True)
+                                Me.ParserBuilder.FilterParser.RemoveHierarchy(nCube)
+                                Me.ParserBuilder.FilterParser.Update(True)
                             End If
                         End If
                         ' False inserts before the destination, which stays on rows.
                         If PivotObj.Destination.GetType Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then
                             If PScripts1.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertHierarchy(dObj, PScripts1, False)
+                                Me.ParserBuilder.RowParser.InsertHierarchy(dObj, PScripts1, False)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertHierarchy(dObj, vScript1, False)
+                                Me.ParserBuilder.RowParser.InsertHierarchy(dObj, vScript1, False)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                             vMember2 = CType(PivotObj.Destination, Microsoft.AnalysisServices.AdomdClient.Member)
                             vPivotMember2 = New PivotMember(vMember2.UniqueName, vMember2.Caption, PivotAxisIndex.Rows, AdomdHelper.GetParentLevel(Me.Cube, vMember2))
                             If PScripts1.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember2), PScripts1, False)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vPivotMember2), PScripts1, False)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vPivotMember2), vScript1, False)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vPivotMember2), vScript1, False)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         ElseIf PivotObj.Destination.GetType Is GetType(PivotMember) Then
                             vDestMember2 = CType(PivotObj.Destination, PivotMember)
                             If PScripts1.Count > 0 Then
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vDestMember2), PScripts1, False)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vDestMember2), PScripts1, False)
                             Else
-                                Me.ParserBuilder.RowsAxis.InsertAtMember(dObj, New ParserObject(vDestMember2), vScript1, False)
+                                Me.ParserBuilder.RowParser.InsertAtMember(dObj, New ParserObject(vDestMember2), vScript1, False)
                             End If
-                            Me.ParserBuilder.RowsAxis.UpdateAxis(PivotAxisIndex.Rows, False)
+                            Me.ParserBuilder.RowParser.UpdateAxis(PivotAxisIndex.Rows, False)
                             strMDX = mvarParserBuilder.Script
                         End If
                 End Select

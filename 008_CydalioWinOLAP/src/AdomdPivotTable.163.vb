@@ -65,18 +65,18 @@ Partial Public Class AdomdPivotTable
                             ' On the slicer axis no member is added and the MDX stays empty,
                             ' so no query is run.
                             Case PivotAxisIndex.Slicer
-                                mvarParserHierarchy = ParserBuilder.AxisSlicer.Hierarchies(mvarHierarchy.DimensionHierarchyName)
+                                mvarParserHierarchy = ParserBuilder.FilterParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
                             Case PivotAxisIndex.AxisIndexColumn
-                                mvarParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarHierarchy.DimensionHierarchyName)
+                                mvarParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
                                 ' The member is added before the rebuild so that the rebuilt
                                 ' MDX includes it.
-                                ParserBuilder.AxisColumns.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
-                                ParserBuilder.AxisColumns.RebuildAxis(mvarAxis, False)
+                                ParserBuilder.ColumnParser.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
+                                ParserBuilder.ColumnParser.RebuildAxis(mvarAxis, False)
                                 mvarMdx = mvarParserBuilder.MDX
                             Case PivotAxisIndex.AxisIndexRow
-                                mvarParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarHierarchy.DimensionHierarchyName)
-                                ParserBuilder.AxisRows.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
-                                ParserBuilder.AxisRows.RebuildAxis(mvarAxis, False)
+                                mvarParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
+                                ParserBuilder.RowParser.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
+                                ParserBuilder.RowParser.RebuildAxis(mvarAxis, False)
                                 mvarMdx = mvarParserBuilder.MDX
                         End Select
                     End If
@@ -108,12 +108,12 @@ Partial Public Class AdomdPivotTable
                         ' the MDX empty.
                         Select Case mvarTempAxis
                             Case PivotAxisIndex.AxisIndexColumn
-                                mvarTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
-                                ParserBuilder.AxisColumns.RebuildAxis(mvarTempAxis, True)
+                                mvarTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarTempHierarchy.DimensionHierarchyName)
+                                ParserBuilder.ColumnParser.RebuildAxis(mvarTempAxis, True)
                                 mvarMdx = mvarParserBuilder.MDX
                             Case PivotAxisIndex.AxisIndexRow
-                                mvarTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarTempHierarchy.DimensionHierarchyName)
-                                ParserBuilder.AxisRows.RebuildAxis(mvarTempAxis, True)
+                                mvarTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarTempHierarchy.DimensionHierarchyName)
+                                ParserBuilder.RowParser.RebuildAxis(mvarTempAxis, True)
                                 mvarMdx = mvarParserBuilder.MDX
                         End Select
                     End If
@@ -132,16 +132,16 @@ Partial Public Class AdomdPivotTable
                     ' act. Any other axis leaves the MDX empty.
                     Select Case mvarNewTempAxis
                         Case PivotAxisIndex.AxisIndexColumn
-                            mvarNewTempParserHierarchy = ParserBuilder.AxisColumns.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            mvarNewTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
                             ' The member is removed before the rebuild so that the new MDX no
                             ' longer refers to it.
-                            ParserBuilder.AxisColumns.RemoveCalculatedMember(mvarNewTempCalculatedMember)
-                            ParserBuilder.AxisColumns.RebuildAxis(mvarNewTempAxis, True)
+                            ParserBuilder.ColumnParser.RemoveCalculatedMember(mvarNewTempCalculatedMember)
+                            ParserBuilder.ColumnParser.RebuildAxis(mvarNewTempAxis, True)
                             mvarMdx = mvarParserBuilder.MDX
                         Case PivotAxisIndex.AxisIndexRow
-                            mvarNewTempParserHierarchy = ParserBuilder.AxisRows.Hierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
-                            ParserBuilder.AxisRows.RemoveCalculatedMember(mvarNewTempCalculatedMember)
-                            ParserBuilder.AxisRows.RebuildAxis(mvarNewTempAxis, True)
+                            mvarNewTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            ParserBuilder.RowParser.RemoveCalculatedMember(mvarNewTempCalculatedMember)
+                            ParserBuilder.RowParser.RebuildAxis(mvarNewTempAxis, True)
                             mvarMdx = mvarParserBuilder.MDX
                     End Select
                 End If

@@ -22,7 +22,7 @@ Partial Public Class AdomdPivotTable
         MyParserHierarchy = Nothing
         MyAxis = PivotAxisIndex.None
 
-        MyParserHierarchy = CType(mvarParserBuilder.Columns.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+        MyParserHierarchy = CType(mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
         If Not MyParserHierarchy Is Nothing Then
             ' The parser flag and the layout flag are each negated on their own, so they stay
             ' in step only if they already matched.
@@ -34,7 +34,7 @@ Partial Public Class AdomdPivotTable
             Next
             MyAxis = PivotAxisIndex.Columns
         Else
-            MyParserHierarchy = CType(mvarParserBuilder.Rows.Hierarchies(MyHierarchy.UniqueName), ParserHierarchy)
+            MyParserHierarchy = CType(mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName), ParserHierarchy)
             If Not MyParserHierarchy Is Nothing Then
                 MyParserHierarchy.VisualTotals = Not MyParserHierarchy.VisualTotals
                 For Each MyPivotHierarchy2 In Me.PivotLayout.Axes(1).Hierarchies
@@ -54,10 +54,10 @@ Partial Public Class AdomdPivotTable
         MyQuery = ""
         Select Case MyAxis
             Case PivotAxisIndex.Columns
-                Me.ParserBuilder.Columns.SetVisualTotals(MyAxis, False)
+                Me.ParserBuilder.ColumnParser.SetVisualTotals(MyAxis, False)
                 MyQuery = mvarParserBuilder.GetQuery()
             Case PivotAxisIndex.Rows
-                Me.ParserBuilder.Rows.SetVisualTotals(MyAxis, False)
+                Me.ParserBuilder.RowParser.SetVisualTotals(MyAxis, False)
                 MyQuery = mvarParserBuilder.GetQuery()
         End Select
 

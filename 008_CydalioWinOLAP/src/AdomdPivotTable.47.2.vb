@@ -79,7 +79,7 @@ Partial Public Class AdomdPivotTable
                                 vHier = Me.Cube.Hierarchies(vHierarchy.UniqueName)
                                 If Not vHier Is Nothing Then
                                     vPivotHier = New PivotHierarchy(vHier, PivotAxisIndex.ColumnAxis)
-                                    vParserHierarchy = Me.mvarParserBuilder.ColumnAxis.Hierarchies(vHier.UniqueName)
+                                    vParserHierarchy = Me.mvarParserBuilder.ColumnParser.ParserHierarchies(vHier.UniqueName)
                                     If vParserHierarchy Is Nothing = False Then
                                         vPivotHier.DisplayMode = vParserHierarchy.DisplayMode
                                         vPivotHier.DrillToMembers = vParserHierarchy.DrillToMembers
@@ -111,12 +111,12 @@ Partial Public Class AdomdPivotTable
                             For Each vPivotHier In Me.PivotAxes(0).Hierarchies
                                 vMemberName5 = Me.PivotAxes(0).Member(vPivotHier.Hierarchy)
                                 vValuePath = New Connectors.Olap.CVMdxMember(CType(vPivotHier.Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                                Call vParserBuilder.ColumnAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                                Call vParserBuilder.ColumnParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                                 ' A hierarchy whose metadata is not yet initialized gets its
                                 ' parser entry's path and MDX clause from the pivot hierarchy.
                                 If vPivotHier.Hierarchy.IsInitialized = False Then
-                                    If vParserBuilder.ColumnAxis.Hierarchies.Count > 0 Then
-                                        vParserHierarchy2 = vParserBuilder.ColumnAxis.Hierarchies(vPivotHier.Hierarchy.UniqueName)
+                                    If vParserBuilder.ColumnParser.ParserHierarchies.Count > 0 Then
+                                        vParserHierarchy2 = vParserBuilder.ColumnParser.ParserHierarchies(vPivotHier.Hierarchy.UniqueName)
                                         If vParserHierarchy2 Is Nothing = False Then
                                             vParserHierarchy2.FullyQualifiedPath = vPivotHier.FullyQualifiedPath
                                             vParserHierarchy2.MdxClause = vPivotHier.ParserClause
@@ -127,10 +127,10 @@ Partial Public Class AdomdPivotTable
                         Else
                             vMemberName5 = Me.PivotAxes(0).MemberExpression
                             vValuePath = New Connectors.Olap.CVMdxMember(CType(Me.PivotAxes(0).Hierarchies(0).Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                            Call vParserBuilder.ColumnAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                            Call vParserBuilder.ColumnParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                             vPivotHier = Me.PivotAxes(0).Hierarchies(0)
-                            If vPivotHier Is Nothing = False AndAlso vPivotHier.Hierarchy.IsInitialized = False AndAlso vParserBuilder.ColumnAxis.Hierarchies.Count > 0 Then
-                                vParserHierarchy2 = vParserBuilder.ColumnAxis.Hierarchies(vPivotHier.Hierarchy.UniqueName)
+                            If vPivotHier Is Nothing = False AndAlso vPivotHier.Hierarchy.IsInitialized = False AndAlso vParserBuilder.ColumnParser.ParserHierarchies.Count > 0 Then
+                                vParserHierarchy2 = vParserBuilder.ColumnParser.ParserHierarchies(vPivotHier.Hierarchy.UniqueName)
                                 If vParserHierarchy2 Is Nothing = False Then
                                     vParserHierarchy2.FullyQualifiedPath = vPivotHier.FullyQualifiedPath
                                     vParserHierarchy2.MdxClause = vPivotHier.ParserClause
@@ -139,14 +139,14 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
                 Else
-                    If mvarParserBuilder Is Nothing = False AndAlso mvarParserBuilder.ColumnAxis.Hierarchies.Count > 0 Then
+                    If mvarParserBuilder Is Nothing = False AndAlso mvarParserBuilder.ColumnParser.ParserHierarchies.Count > 0 Then
 
                         If vColAxis.Set Is Nothing = False AndAlso vColAxis.Set.Hierarchies Is Nothing = False AndAlso vColAxis.Set.Hierarchies.Count > 0 Then
                             For Each vHierarchy In vColAxis.Set.Hierarchies
                                 vHier = Me.Cube.Hierarchies(vHierarchy.UniqueName)
                                 If Not vHier Is Nothing Then
                                     vPivotHier = New PivotHierarchy(vHier, PivotAxisIndex.ColumnAxis)
-                                    vParserHierarchy = Me.mvarParserBuilder.ColumnAxis.Hierarchies(vHier.UniqueName)
+                                    vParserHierarchy = Me.mvarParserBuilder.ColumnParser.ParserHierarchies(vHier.UniqueName)
                                     If vParserHierarchy Is Nothing = False Then
                                         vPivotHier.DisplayMode = vParserHierarchy.DisplayMode
                                         vPivotHier.DrillToMembers = vParserHierarchy.DrillToMembers
@@ -173,7 +173,7 @@ Partial Public Class AdomdPivotTable
                             For Each vPivotHier In Me.PivotAxes(0).Hierarchies
                                 vMemberName5 = Me.PivotAxes(0).Member(vPivotHier.Hierarchy)
                                 vValuePath = New Connectors.Olap.CVMdxMember(CType(vPivotHier.Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                                Call mvarParserBuilder.ColumnAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                                Call mvarParserBuilder.ColumnParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                             Next
                         End If
                     End If
@@ -250,7 +250,7 @@ Partial Public Class AdomdPivotTable
                                 vHier1 = Me.Cube.Hierarchies(vHierarchy1.UniqueName)
                                 If Not vHier1 Is Nothing Then
                                     vPivotHier = New PivotHierarchy(vHier1, PivotAxisIndex.RowAxis)
-                                    vParserHierarchy = Me.mvarParserBuilder.RowAxis.Hierarchies(vHier1.UniqueName)
+                                    vParserHierarchy = Me.mvarParserBuilder.RowParser.ParserHierarchies(vHier1.UniqueName)
                                     If vParserHierarchy Is Nothing = False Then
                                         vPivotHier.DisplayMode = vParserHierarchy.DisplayMode
                                         vPivotHier.DrillToMembers = vParserHierarchy.DrillToMembers
@@ -278,12 +278,12 @@ Partial Public Class AdomdPivotTable
                             For Each vPivotHier In Me.PivotAxes(1).Hierarchies
                                 vMemberName5 = Me.PivotAxes(1).Member(vPivotHier.Hierarchy)
                                 vValuePath = New Connectors.Olap.CVMdxMember(CType(vPivotHier.Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                                Call vParserBuilder.RowAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                                Call vParserBuilder.RowParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                                 If vPivotHier.Hierarchy.IsInitialized = False Then
 
-                                    If vParserBuilder.RowAxis.Hierarchies.Count > 0 Then
+                                    If vParserBuilder.RowParser.ParserHierarchies.Count > 0 Then
 
-                                        vParserHierarchy2 = vParserBuilder.RowAxis.Hierarchies(vPivotHier.Hierarchy.UniqueName)
+                                        vParserHierarchy2 = vParserBuilder.RowParser.ParserHierarchies(vPivotHier.Hierarchy.UniqueName)
                                         If vParserHierarchy2 Is Nothing = False Then
                                             vParserHierarchy2.FullyQualifiedPath = vPivotHier.FullyQualifiedPath
                                             vParserHierarchy2.MdxClause = vPivotHier.ParserClause
@@ -295,10 +295,10 @@ Partial Public Class AdomdPivotTable
                         Else
                             vMemberName5 = Me.PivotAxes(1).MemberExpression
                             vValuePath = New Connectors.Olap.CVMdxMember(CType(Me.PivotAxes(1).Hierarchies(0).Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                            Call vParserBuilder.RowAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                            Call vParserBuilder.RowParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                             vPivotHier = Me.PivotAxes(1).Hierarchies(0)
-                            If vPivotHier Is Nothing = False AndAlso vPivotHier.Hierarchy.IsInitialized = False AndAlso vParserBuilder.RowAxis.Hierarchies.Count > 0 Then
-                                vParserHierarchy2 = vParserBuilder.RowAxis.Hierarchies(vPivotHier.Hierarchy.UniqueName)
+                            If vPivotHier Is Nothing = False AndAlso vPivotHier.Hierarchy.IsInitialized = False AndAlso vParserBuilder.RowParser.ParserHierarchies.Count > 0 Then
+                                vParserHierarchy2 = vParserBuilder.RowParser.ParserHierarchies(vPivotHier.Hierarchy.UniqueName)
                                 If vParserHierarchy2 Is Nothing = False Then
                                     vParserHierarchy2.FullyQualifiedPath = vPivotHier.FullyQualifiedPath
                                     vParserHierarchy2.MdxClause = vPivotHier.ParserClause
@@ -310,13 +310,13 @@ Partial Public Class AdomdPivotTable
 
                 Else
 
-                    If mvarParserBuilder Is Nothing = False AndAlso mvarParserBuilder.RowAxis.Hierarchies.Count > 0 Then
+                    If mvarParserBuilder Is Nothing = False AndAlso mvarParserBuilder.RowParser.ParserHierarchies.Count > 0 Then
                         If vRowAxis.Set Is Nothing = False AndAlso vRowAxis.Set.Hierarchies Is Nothing = False AndAlso vRowAxis.Set.Hierarchies.Count > 0 Then
                             For Each vHierarchy1 In vRowAxis.Set.Hierarchies
                                 vHier1 = Me.Cube.Hierarchies(vHierarchy1.UniqueName)
                                 If Not vHier1 Is Nothing Then
                                     vPivotHier = New PivotHierarchy(vHier1, PivotAxisIndex.RowAxis)
-                                    vParserHierarchy = Me.mvarParserBuilder.RowAxis.Hierarchies(vHier1.UniqueName)
+                                    vParserHierarchy = Me.mvarParserBuilder.RowParser.ParserHierarchies(vHier1.UniqueName)
                                     If vParserHierarchy Is Nothing = False Then
                                         vPivotHier.DisplayMode = vParserHierarchy.DisplayMode
                                         vPivotHier.DrillToMembers = vParserHierarchy.DrillToMembers
@@ -343,7 +343,7 @@ Partial Public Class AdomdPivotTable
                             For Each vPivotHier In Me.PivotAxes(1).Hierarchies
                                 vMemberName5 = Me.PivotAxes(1).Member(vPivotHier.Hierarchy)
                                 vValuePath = New Connectors.Olap.CVMdxMember(CType(vPivotHier.Hierarchy, Connectors.Olap.Hierarchy), vMemberName5)
-                                Call mvarParserBuilder.RowAxis.Parse(New OlapParser.ParserObject(vValuePath), True)
+                                Call mvarParserBuilder.RowParser.Parse(New OlapParser.ParserObject(vValuePath), True)
                             Next
 
                         End If
@@ -450,7 +450,7 @@ Partial Public Class AdomdPivotTable
                             If Not String.IsNullOrEmpty(mvarRefreshCellsetFilter) AndAlso mvarRefreshCellsetFilter.Equals(mbr.UniqueName) Then
                                 vFilter.IsMember = True
                                 If MyRebuild Then
-                                    vParserBuilder.FilterAxis.ParserObjects.Add(New OlapParser.ParserObject(vMember))
+                                    vParserBuilder.FilterParser.ParserObjects.Add(New OlapParser.ParserObject(vMember))
                                 End If
                             Else
                                 vFilter.IsMember = False
@@ -546,16 +546,16 @@ Partial Public Class AdomdPivotTable
 
                 ' Parser objects are pushed to an axis only if parsing produced any, so an empty
                 ' axis leaves the builder's axis state untouched.
-                If vParserBuilder.ColumnAxis.ParserObjects.Count > 0 Then
-                    Call vParserBuilder.ColumnAxis.SetParserObjects(PivotAxisIndex.ColumnAxis, False)
+                If vParserBuilder.ColumnParser.ParserObjects.Count > 0 Then
+                    Call vParserBuilder.ColumnParser.SetParserObjects(PivotAxisIndex.ColumnAxis, False)
                 End If
 
-                If vParserBuilder.RowAxis.ParserObjects.Count > 0 Then
-                    Call vParserBuilder.RowAxis.SetParserObjects(PivotAxisIndex.RowAxis, False)
+                If vParserBuilder.RowParser.ParserObjects.Count > 0 Then
+                    Call vParserBuilder.RowParser.SetParserObjects(PivotAxisIndex.RowAxis, False)
                 End If
 
-                If vParserBuilder.FilterAxis.ParserObjects.Count > 0 Then
-                    Call vParserBuilder.FilterAxis.SetFilterObjects(True)
+                If vParserBuilder.FilterParser.ParserObjects.Count > 0 Then
+                    Call vParserBuilder.FilterParser.SetFilterObjects(True)
                 End If
 
                 ' The current member filter is replayed into the new builder, so it survives the

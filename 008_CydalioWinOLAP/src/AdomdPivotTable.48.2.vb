@@ -63,12 +63,12 @@ Partial Public Class AdomdPivotTable
                 ' fields.
                 If Me.Fields.Count > 0 Then
                     If Not mvarParserBuilder Is Nothing Then
-                        mvarParserBuilder.Rows.AddHierarchies(Me.RowHierarchies)
-                        mvarParserBuilder.Rows.AddLevels(Me.RowLevels)
-                        mvarParserBuilder.Rows.AddMembers(Me.RowMembers)
-                        mvarParserBuilder.Columns.AddHierarchies(Me.ColumnHierarchies)
-                        mvarParserBuilder.Columns.AddLevels(Me.ColumnLevels)
-                        mvarParserBuilder.Columns.AddMembers(Me.ColumnMembers)
+                        mvarParserBuilder.RowParser.AddHierarchies(Me.RowHierarchies)
+                        mvarParserBuilder.RowParser.AddLevels(Me.RowLevels)
+                        mvarParserBuilder.RowParser.AddMembers(Me.RowMembers)
+                        mvarParserBuilder.ColumnParser.AddHierarchies(Me.ColumnHierarchies)
+                        mvarParserBuilder.ColumnParser.AddLevels(Me.ColumnLevels)
+                        mvarParserBuilder.ColumnParser.AddMembers(Me.ColumnMembers)
                         mvarParserBuilder.AddFilters(Me.FilterMembers)
 
                         If Me.IsRefreshEnabled Then

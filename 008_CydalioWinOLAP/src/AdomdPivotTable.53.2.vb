@@ -187,9 +187,9 @@ Partial Public Class AdomdPivotTable
         ' for the axis it is on.
         Select Case Axis
             Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
-                ParserHierarchy = Me.ParserBuilder.Columns.Hierarchies.Item(ResultHierarchy.UniqueName)
+                ParserHierarchy = Me.ParserBuilder.ColumnParser.ParserHierarchies.Item(ResultHierarchy.UniqueName)
             Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
-                ParserHierarchy = Me.ParserBuilder.Rows.Hierarchies.Item(ResultHierarchy.UniqueName)
+                ParserHierarchy = Me.ParserBuilder.RowParser.ParserHierarchies.Item(ResultHierarchy.UniqueName)
         End Select
 
         If ParserHierarchy Is Nothing Then

@@ -74,17 +74,17 @@ Partial Public Class AdomdPivotTable
 
             Select Case mPivotAxisIndex
                 Case PivotAxisIndex.Columns
-                    mParserHierarchy = DirectCast(ParserBuilder.Columns.Hierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
-                    ParserBuilder.Columns.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
-                    ParserBuilder.Columns.SetTableAxisVisibility(mPivotAxisIndex, False)
+                    mParserHierarchy = DirectCast(ParserBuilder.ColumnParser.ParserHierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
+                    ParserBuilder.ColumnParser.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
+                    ParserBuilder.ColumnParser.SetTableAxisVisibility(mPivotAxisIndex, False)
                     ' The query is read only after the new object has been added to the axis, so
                     ' that object is part of the expansion.
                     Query = mvarParserBuilder.QueryExpand
 
                 Case PivotAxisIndex.Rows
-                    mParserHierarchy = DirectCast(ParserBuilder.Rows.Hierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
-                    ParserBuilder.Rows.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
-                    ParserBuilder.Rows.SetTableAxisVisibility(mPivotAxisIndex, False)
+                    mParserHierarchy = DirectCast(ParserBuilder.RowParser.ParserHierarchies(mHierarchy.UniqueName), Cydalio.OlapParser.ParserHierarchy)
+                    ParserBuilder.RowParser.AddObject(mHierarchy, New Cydalio.OlapParser.ParserObject(mPivotMember))
+                    ParserBuilder.RowParser.SetTableAxisVisibility(mPivotAxisIndex, False)
                     Query = mvarParserBuilder.QueryExpand
 
             End Select

@@ -414,7 +414,7 @@ Partial Public Class AdomdPivotTable
                 If nodeFunction.Name = "InnerFunction" Then
                     Dim oAxisFunction As ParserFunction = XmlToParserFunction(nodeFunction, Me.OlapTree, Olap.Data.PivotAxisIndex.Columns)
                     If oAxisFunction IsNot Nothing Then
-                        oParser.Functions.Add(oAxisFunction)
+                        oParser.ParserFunctions.Add(oAxisFunction)
                     End If
                 End If
             Next

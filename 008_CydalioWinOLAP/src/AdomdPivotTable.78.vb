@@ -112,14 +112,14 @@ Partial Public Class AdomdPivotTable
 
                         ' The member's hierarchy has to be on the column axis under its unique
                         ' name. Its parser hierarchy is used without a check.
-                        mvarParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
+                        mvarParserHierarchy = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
                         mvarCurrentCube = Me.Cube
                         mvarMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                         Call mvarMember.ApplyFunction(mvarFunction)
                         Call mvarParserHierarchy.AddTopCountSet(mvarMember, True, 0, "")
 
                         ' Add Existing Expansions to the pivot table
-                        Call Me.ParserBuilder.ColumnAxis.AddExpansions(PivotAxisIndex.Columns, False)
+                        Call Me.ParserBuilder.ColumnParser.AddExpansions(PivotAxisIndex.Columns, False)
 
                         ' The text is read from mvarParserBuilder, while the set and expansions
                         ' were added through Me.ParserBuilder. Both have to refer to the same
@@ -128,14 +128,14 @@ Partial Public Class AdomdPivotTable
 
                     Case 1
 
-                        mvarParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
+                        mvarParserHierarchy = CType(Me.ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
                         mvarCurrentCube = Me.Cube
                         mvarSecondMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                         Call mvarSecondMember.ApplyFunction(mvarFunction)
                         Call mvarParserHierarchy.AddTopCountSet(mvarSecondMember, True, 0, "")
 
                         ' Add Existing Expansions to the pivot table
-                        Call Me.ParserBuilder.RowAxis.AddExpansions(PivotAxisIndex.Rows, False)
+                        Call Me.ParserBuilder.RowParser.AddExpansions(PivotAxisIndex.Rows, False)
 
                         strMdxQuery = mvarParserBuilder.ToString()
 
@@ -182,27 +182,27 @@ Partial Public Class AdomdPivotTable
 
                         Case 0
 
-                            mvarAxisParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
+                            mvarAxisParserHierarchy = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
                             mvarCurrentCube = Me.Cube
                             mvarMember2 = New PivotMember(mvarAxisAdomdMember.UniqueName, mvarAxisAdomdMember.Caption, mvarAxisIndex2, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAxisAdomdMember))
                             Call mvarMember2.ApplyFunction(mvarFunction)
                             Call mvarAxisParserHierarchy.AddTopPercentSet(mvarMember2, True, 0, "")
 
                             ' Add Existing Expansions to the pivot table
-                            Call Me.ParserBuilder.ColumnAxis.AddExpansions(PivotAxisIndex.Columns, False)
+                            Call Me.ParserBuilder.ColumnParser.AddExpansions(PivotAxisIndex.Columns, False)
 
                             strMdxQuery = mvarParserBuilder.ToString()
 
                         Case 1
 
-                            mvarAxisParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
+                            mvarAxisParserHierarchy = CType(Me.ParserBuilder.RowParser.ParserHierarchies(mvarAxisHierarchy.UniqueName), ParserHierarchy)
                             mvarCurrentCube = Me.Cube
                             mvarSecondMember2 = New PivotMember(mvarAxisAdomdMember.UniqueName, mvarAxisAdomdMember.Caption, mvarAxisIndex2, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAxisAdomdMember))
                             Call mvarSecondMember2.ApplyFunction(mvarFunction)
                             Call mvarAxisParserHierarchy.AddTopPercentSet(mvarSecondMember2, True, 0, "")
 
                             ' Add Existing Expansions to the pivot table
-                            Call Me.ParserBuilder.RowAxis.AddExpansions(PivotAxisIndex.Rows, False)
+                            Call Me.ParserBuilder.RowParser.AddExpansions(PivotAxisIndex.Rows, False)
 
                             strMdxQuery = mvarParserBuilder.ToString()
 
@@ -318,7 +318,7 @@ Partial Public Class AdomdPivotTable
 
                 Case 0
 
-                    mvarParserHierarchy = CType(Me.ParserBuilder.ColumnAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
+                    mvarParserHierarchy = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
                     mvarCurrentCube = Me.Cube
                     mvarMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                     Call mvarMember.ApplyFunction(mvarFunction)
@@ -326,20 +326,20 @@ Partial Public Class AdomdPivotTable
                     Call mvarParserHierarchy.AddBottomCountSet(mvarMember, False, 0, "")
 
                     ' Add Existing Expansions to the pivot table
-                    Call Me.ParserBuilder.ColumnAxis.AddExpansions(PivotAxisIndex.Columns, False)
+                    Call Me.ParserBuilder.ColumnParser.AddExpansions(PivotAxisIndex.Columns, False)
 
                     strMdxQuery = mvarParserBuilder.ToString()
 
                 Case 1
 
-                    mvarParserHierarchy = CType(Me.ParserBuilder.RowAxis.Hierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
+                    mvarParserHierarchy = CType(Me.ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.UniqueName), ParserHierarchy)
                     mvarCurrentCube = Me.Cube
                     mvarSecondMember = New PivotMember(mvarAdomdMember.UniqueName, mvarAdomdMember.Caption, mvarAxisIndex, AdomdHelper.GetParentLevel(mvarCurrentCube, mvarAdomdMember))
                     Call mvarSecondMember.ApplyFunction(mvarFunction)
                     Call mvarParserHierarchy.AddBottomCountSet(mvarSecondMember, False, 0, "")
 
                     ' Add Existing Expansions to the pivot table
-                    Call Me.ParserBuilder.RowAxis.AddExpansions(PivotAxisIndex.Rows, False)
+                    Call Me.ParserBuilder.RowParser.AddExpansions(PivotAxisIndex.Rows, False)
 
                     strMdxQuery = mvarParserBuilder.ToString()
 

@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
                 Case 0
                     ' The hierarchy is found on the columns axis by its unique name, so it
                     ' must already be on that axis of the parser builder.
-                    ph = CType(Me.ParserBuilder.Columns.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     aPivotMember = New PivotMember(aMember.UniqueName, aMember.LevelName, AxisIndex, ParentLevel)
@@ -76,16 +76,16 @@ Partial Public Class AdomdPivotTable
                     Me.AddMemberDescendants(ph, aPivotMember, True)
                     ' The axis is refreshed before BuildQuery, so the query text includes the
                     ' descendants just added.
-                    Me.RefreshAxis(Me.ParserBuilder.Columns, AxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.ColumnParser, AxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
                 Case 1
-                    ph = CType(Me.ParserBuilder.Rows.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.RowParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     aPivotMember = New PivotMember(aMember.UniqueName, aMember.LevelName, AxisIndex, ParentLevel)
                     aPivotMember.DescendantsLevel = aLevel
                     Me.AddMemberDescendants(ph, aPivotMember, True)
-                    Me.RefreshAxis(Me.ParserBuilder.Rows, AxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.RowParser, AxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
             End Select
         End If
@@ -142,7 +142,7 @@ Partial Public Class AdomdPivotTable
             Dim aPivotMember As PivotMember
             Select Case AxisIndex
                 Case 1
-                    ph = CType(Me.ParserBuilder.Rows.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.RowParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     aPivotMember = New PivotMember(aMember.UniqueName, aMember.LevelName, AxisIndex, ParentLevel)
@@ -150,16 +150,16 @@ Partial Public Class AdomdPivotTable
                     ' False here is the only difference from the handler above, which passes
                     ' True.
                     Me.AddMemberDescendants(ph, aPivotMember, False)
-                    Me.RefreshAxis(Me.ParserBuilder.Rows, AxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.RowParser, AxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
                 Case 0
-                    ph = CType(Me.ParserBuilder.Columns.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     aPivotMember = New PivotMember(aMember.UniqueName, aMember.LevelName, AxisIndex, ParentLevel)
                     aPivotMember.DescendantsLevel = aLevel
                     Me.AddMemberDescendants(ph, aPivotMember, False)
-                    Me.RefreshAxis(Me.ParserBuilder.Columns, AxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.ColumnParser, AxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
             End Select
         End If
@@ -205,23 +205,23 @@ Partial Public Class AdomdPivotTable
             Dim ParentLevel As AdomdConMan.Level
             Select Case aPivotAxisIndex
                 Case 0
-                    ph = CType(Me.ParserBuilder.Columns.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.ColumnParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     ' ExpandMember gets no target level, so only the PivotMember built from
                     ' the member's name, level name, axis and parent level drives the
                     ' expansion.
                     Me.ExpandMember(ph, New PivotMember(aMember.UniqueName, aMember.LevelName, aPivotAxisIndex, ParentLevel), True)
-                    Me.RefreshAxis(Me.ParserBuilder.Columns, aPivotAxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.ColumnParser, aPivotAxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
                 Case 1
-                    ph = CType(Me.ParserBuilder.Rows.Hierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
+                    ph = CType(Me.ParserBuilder.RowParser.ParserHierarchies.Item(ParentHierarchy.UniqueName), ParserHierarchy)
                     cube = CType(Me.Cube, AdomdConMan.Cube)
                     ParentLevel = AdomdHelper.GetParentLevel(cube, aMember)
                     Me.ExpandMember(ph, New PivotMember(aMember.UniqueName, aMember.LevelName, aPivotAxisIndex, ParentLevel), True)
                     ' As with the other handlers, the axis is refreshed before the query is
                     ' rebuilt, so the expansion appears in the command.
-                    Me.RefreshAxis(Me.ParserBuilder.Rows, aPivotAxisIndex, False)
+                    Me.RefreshAxis(Me.ParserBuilder.RowParser, aPivotAxisIndex, False)
                     sCmd = CStr(mvarParserBuilder.BuildQuery())
             End Select
         End If

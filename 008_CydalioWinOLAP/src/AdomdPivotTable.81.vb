@@ -65,20 +65,20 @@ Partial Public Class AdomdPivotTable
                 Case PivotAxisIndex.Columns
                     ' The member's hierarchy must already be on the column axis, because h is
                     ' used without a check.
-                    h = CType(ParserBuilder.Columns.Hierarchies.Find(MyHier.UniqueName), ParserHierarchy)
+                    h = CType(ParserBuilder.ColumnParser.ParserHierarchies.Find(MyHier.UniqueName), ParserHierarchy)
                     h.ExpandLevelExt(New PivotMember(MyMember.UniqueName, _
                                                      MyMember.Name, ai, _
                                                      AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember)), False)
                     ' Order matters here: expand, refresh the axis, then build the query text
                     ' from it.
-                    ParserBuilder.Columns.Update(ai, False)
+                    ParserBuilder.ColumnParser.Update(ai, False)
                     key = mvarParserBuilder.BuildQuery()
                 Case PivotAxisIndex.Rows
-                    h = CType(ParserBuilder.Rows.Hierarchies.Find(MyHier.UniqueName), ParserHierarchy)
+                    h = CType(ParserBuilder.RowParser.ParserHierarchies.Find(MyHier.UniqueName), ParserHierarchy)
                     h.ExpandLevelExt(New PivotMember(MyMember.UniqueName, _
                                                      MyMember.Name, ai, _
                                                      AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember)), False)
-                    ParserBuilder.Rows.Update(ai, False)
+                    ParserBuilder.RowParser.Update(ai, False)
                     key = mvarParserBuilder.BuildQuery()
             End Select
         End If
@@ -162,7 +162,7 @@ Partial Public Class AdomdPivotTable
             Case PivotAxisIndex.Columns
                 ' The hierarchy must already be on the column axis, because h is used without
                 ' a check.
-                h = CType(ParserBuilder.Columns.Hierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
+                h = CType(ParserBuilder.ColumnParser.ParserHierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
                 Dim nextMember As PivotMember = New PivotMember(MyMember.UniqueName, _
                                                                 MyMember.Name, ai, _
                                                                 AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember))
@@ -170,18 +170,18 @@ Partial Public Class AdomdPivotTable
                 ' submenu.
                 nextMember.NextLevel = lev
                 h.ExpandNextLevel(nextMember, True)
-                ParserBuilder.Columns.Update(ai, False)
+                ParserBuilder.ColumnParser.Update(ai, False)
                 key = mvarParserBuilder.BuildQuery()
             Case PivotAxisIndex.Rows
                 ' The hierarchy must already be on the row axis, because h is used without a
                 ' check.
-                h = CType(ParserBuilder.Rows.Hierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
+                h = CType(ParserBuilder.RowParser.ParserHierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
                 Dim nextMember As PivotMember = New PivotMember(MyMember.UniqueName, _
                                                                 MyMember.Name, ai, _
                                                                 AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember))
                 nextMember.NextLevel = lev
                 h.ExpandNextLevel(nextMember, True)
-                ParserBuilder.Rows.Update(ai, False)
+                ParserBuilder.RowParser.Update(ai, False)
                 key = mvarParserBuilder.BuildQuery()
         End Select
 
@@ -258,7 +258,7 @@ Partial Public Class AdomdPivotTable
         ' Let's go expand the members for the selected level.
         Select Case ai
             Case PivotAxisIndex.Columns
-                h = CType(ParserBuilder.Columns.Hierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
+                h = CType(ParserBuilder.ColumnParser.ParserHierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
                 Dim nextMember As PivotMember = New PivotMember(MyMember.UniqueName, _
                                                                 MyMember.Name, ai, _
                                                                 AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember))
@@ -266,16 +266,16 @@ Partial Public Class AdomdPivotTable
                 ' Same argument order as the non-Ext handler: NextLevel is set first, then the
                 ' axis is updated, then the query is built.
                 h.ExpandNextLevelExt(nextMember, True)
-                ParserBuilder.Columns.Update(ai, False)
+                ParserBuilder.ColumnParser.Update(ai, False)
                 key = mvarParserBuilder.BuildQuery()
             Case PivotAxisIndex.Rows
-                h = CType(ParserBuilder.Rows.Hierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
+                h = CType(ParserBuilder.RowParser.ParserHierarchies.Find(adomdHier.UniqueName), ParserHierarchy)
                 Dim nextMember As PivotMember = New PivotMember(MyMember.UniqueName, _
                                                                 MyMember.Name, ai, _
                                                                 AdomdHelper.GetParentLevel(CType(MyBase.Cube, Connectors.Olap.Cube), MyMember))
                 nextMember.NextLevel = lev
                 h.ExpandNextLevelExt(nextMember, True)
-                ParserBuilder.Rows.Update(ai, False)
+                ParserBuilder.RowParser.Update(ai, False)
                 key = mvarParserBuilder.BuildQuery()
         End Select
 

@@ -80,19 +80,19 @@ Partial Public Class AdomdPivotTable
         fndFunction = QMyCell Is Nothing AndAlso MyCellFilter Is Nothing
         If fndFunction Then Exit Sub
 
-        MyPP = Me.ParserBuilder.Columns
-        QM1 = Me.ParserBuilder.Rows
+        MyPP = Me.ParserBuilder.ColumnParser
+        QM1 = Me.ParserBuilder.RowParser
         fndFunction = QMyCell IsNot Nothing
         If fndFunction Then
             QM1.SubFunctions.Add(QMyCell)
             ' The axis text must be redrawn before ToOlapString, or the new filter is missing
             ' from the query.
-            Me.ParserBuilder.Rows.ReDrawString(PivotAxisIndex.RowAxis, False)
+            Me.ParserBuilder.RowParser.ReDrawString(PivotAxisIndex.RowAxis, False)
         End If
         fndFunction = MyCellFilter IsNot Nothing
         If fndFunction Then
             MyPP.SubFunctions.Add(MyCellFilter)
-            Me.ParserBuilder.Columns.ReDrawString(PivotAxisIndex.ColumnAxis, False)
+            Me.ParserBuilder.ColumnParser.ReDrawString(PivotAxisIndex.ColumnAxis, False)
         End If
 
         ' The query text is built only after both axes have been redrawn. An empty result runs
@@ -173,16 +173,16 @@ Partial Public Class AdomdPivotTable
                 ' A member that is on neither the row axis nor the column axis is ignored.
                 Select Case MyDDAxe
                     Case PivotAxisIndex.ColumnAxis
-                        MyPP = Me.ParserBuilder.Columns.Hierarchies(MyHierarchy.UniqueName)
+                        MyPP = Me.ParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName)
                         MyPP.AddMember(New PivotMember(MyMember.UniqueName, MyMember.Caption, MyDDAxe, AdomdHelper.GetParentLevel(Me.Cube, MyMember)), True)
-                        Me.ParserBuilder.Columns.ReDrawString(PivotAxisIndex.ColumnAxis, False)
+                        Me.ParserBuilder.ColumnParser.ReDrawString(PivotAxisIndex.ColumnAxis, False)
                         ' The query text is rebuilt after every member, but only the last text
                         ' is run.
                         MyCellMeasureUnique = mvarParserBuilder.ToOlapString
                     Case PivotAxisIndex.RowAxis
-                        MyPP = Me.ParserBuilder.Rows.Hierarchies(MyHierarchy.UniqueName)
+                        MyPP = Me.ParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName)
                         MyPP.AddMember(New PivotMember(MyMember.UniqueName, MyMember.Caption, MyDDAxe, AdomdHelper.GetParentLevel(Me.Cube, MyMember)), True)
-                        Me.ParserBuilder.Rows.ReDrawString(PivotAxisIndex.RowAxis, False)
+                        Me.ParserBuilder.RowParser.ReDrawString(PivotAxisIndex.RowAxis, False)
                         MyCellMeasureUnique = mvarParserBuilder.ToOlapString
                 End Select
             End If

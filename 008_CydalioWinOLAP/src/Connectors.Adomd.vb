@@ -198,18 +198,18 @@ Partial Public Class AdomdPivotTable
 
                                 Select Case MyAxis
                                     Case PivotAxisIndex.RowAxis
-                                        MyParserHierarchy = ParserBuilder.Rows.Hierarchies(MyHierarchy.UniqueName)
+                                        MyParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName)
                                         MyPivotMember = New PivotMember(FromMember.UniqueName, FromMember.Caption, MyAxis, FromMember.Level)
                                         MyPivotMember.DrillDownLevel = ToMember.Level
                                         MyParserHierarchy.DrillDownMember(MyPivotMember, False)
-                                        ParserBuilder.Rows.UpdateAxis(MyAxis, False)
+                                        ParserBuilder.RowParser.UpdateAxis(MyAxis, False)
                                         MyQuery = mvarParserBuilder.MdxQuery
                                     Case PivotAxisIndex.ColumnAxis
-                                        MyParserHierarchy = ParserBuilder.Columns.Hierarchies(MyHierarchy.UniqueName)
+                                        MyParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName)
                                         MyPivotMember = New PivotMember(FromMember.UniqueName, FromMember.Caption, MyAxis, FromMember.Level)
                                         MyPivotMember.DrillDownLevel = ToMember.Level
                                         MyParserHierarchy.DrillDownMember(MyPivotMember, False)
-                                        ParserBuilder.Columns.UpdateAxis(MyAxis, False)
+                                        ParserBuilder.ColumnParser.UpdateAxis(MyAxis, False)
                                         MyQuery = mvarParserBuilder.MdxQuery
                                 End Select
 
@@ -224,14 +224,14 @@ Partial Public Class AdomdPivotTable
 
                                     Select Case MyAxis
                                         Case PivotAxisIndex.RowAxis
-                                            DrillHierarchy = ParserBuilder.Rows.Hierarchies(MyHierarchy.UniqueName)
+                                            DrillHierarchy = ParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName)
                                             DrillHierarchy.ExpandMember(New PivotMember(MyPath(DrillIndex).UniqueName, MyPath(DrillIndex).Caption, MyAxis, MyPath(DrillIndex).Level), False)
-                                            ParserBuilder.Rows.UpdateAxis(MyAxis, False)
+                                            ParserBuilder.RowParser.UpdateAxis(MyAxis, False)
                                             DrillQuery = mvarParserBuilder.MdxQuery
                                         Case PivotAxisIndex.ColumnAxis
-                                            DrillHierarchy = ParserBuilder.Columns.Hierarchies(MyHierarchy.UniqueName)
+                                            DrillHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName)
                                             DrillHierarchy.ExpandMember(New PivotMember(MyPath(DrillIndex).UniqueName, MyPath(DrillIndex).Caption, MyAxis, MyPath(DrillIndex).Level), False)
-                                            ParserBuilder.Columns.UpdateAxis(MyAxis, False)
+                                            ParserBuilder.ColumnParser.UpdateAxis(MyAxis, False)
                                             DrillQuery = mvarParserBuilder.MdxQuery
                                     End Select
                                 Next

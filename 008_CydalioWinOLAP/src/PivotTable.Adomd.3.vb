@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
                 axisNode = MyMdxQuery.GetFunctionNode(PivotAxisIndex.ColumnAxis)
                 If axisNode IsNot Nothing Then
                     axisNode.RemoveAll()
-                    For Each mdxFunction As ParserFunction In MyMdxParser.Functions
+                    For Each mdxFunction As ParserFunction In MyMdxParser.ParserFunctions
                         Dim AxisFunc As XmlElement = MyMdxQuery.Metadata.CreateNode(DirectCast(axisNode, XmlElement), "AxisFunction")
                     Next
                 End If
@@ -127,7 +127,7 @@ Partial Public Class AdomdPivotTable
                     axisNode = MyMdxQuery.GetFunctionNode(PivotAxisIndex.RowAxis)
                     If axisNode IsNot Nothing Then
                         axisNode.RemoveAll()
-                        For Each RowFunction As ParserFunction In MyAdomdParser.Functions
+                        For Each RowFunction As ParserFunction In MyAdomdParser.ParserFunctions
                             Dim AxisFunc As XmlElement = MyMdxQuery.Metadata.CreateNode(DirectCast(axisNode, XmlElement), "AxisFunction")
                         Next
                     End If
