@@ -52,7 +52,7 @@ Namespace Win.OLAP
                 ' The value is dropped silently when column sizes are not kept; a later read then
                 ' returns -1.
                 If Me.KeepColumnSizes Then
-                    Me.PivotProperties("FixedColumnWidth", GetType(Integer)) = value
+                    Me.PivotProperties.SetProperty("FixedColumnWidth", GetType(Integer), value)
                 End If
             End Set
         End Property
@@ -87,7 +87,7 @@ Namespace Win.OLAP
             End Get
             Set(ByVal value As Integer)
                 If Me.KeepRowSizes Then
-                    Me.PivotProperties("RowHeight", GetType(Integer)) = value
+                    Me.PivotProperties.SetProperty("RowHeight", GetType(Integer), value)
                 End If
             End Set
         End Property
@@ -114,7 +114,7 @@ Namespace Win.OLAP
             End Get
             Set(ByVal value As Integer)
                 If Me.KeepColumnSizes Then
-                    Me.PivotProperties("ColumnWidth", GetType(Integer)) = value
+                    Me.PivotProperties.SetProperty("ColumnWidth", GetType(Integer), value)
                 End If
             End Set
         End Property
@@ -131,7 +131,7 @@ Namespace Win.OLAP
             End Get
             Set(ByVal MyValue As Boolean)
                 ' Auto-size flags are always saved, whatever KeepRowSizes or KeepColumnSizes say.
-                Me.PivotProperties("AutoResizeRows", GetType(Boolean)) = MyValue
+                Me.PivotProperties.SetProperty("AutoResizeRows", GetType(Boolean), MyValue)
             End Set
         End Property
 
@@ -147,7 +147,7 @@ Namespace Win.OLAP
                 Return True
             End Get
             Set(ByVal MyValue As Boolean)
-                Me.PivotProperties("AutoResizeColumns", GetType(Boolean)) = MyValue
+                Me.PivotProperties.SetProperty("AutoResizeColumns", GetType(Boolean), MyValue)
             End Set
         End Property
 

@@ -54,7 +54,7 @@ Namespace Win.OLAP
             Dim oValue As XmlElement
             Dim objSparklineInfo As SparklineInfo
 
-            oXmlNodeListPivotSparklines = MyPivotQuery.PivotSparklines
+            oXmlNodeListPivotSparklines = MyPivotQuery.SparklinesNode
             If (oXmlNodeListPivotSparklines Is Nothing) Then Return
             If (oXmlNodeListPivotSparklines.ChildNodes Is Nothing) Then Return
             If (oXmlNodeListPivotSparklines.ChildNodes.Count = 0) Then Return
@@ -89,7 +89,7 @@ Namespace Win.OLAP
             ' default style rather than the previous query's settings.
             Me.PivotStyle.Reset()
 
-            oXmlNodeListPivotStylings = MyPivotQuery.PivotStyles
+            oXmlNodeListPivotStylings = MyPivotQuery.PivotStylesNode
             If (oXmlNodeListPivotStylings Is Nothing) Then Return
             If (oXmlNodeListPivotStylings.ChildNodes Is Nothing) Then Return
             If (oXmlNodeListPivotStylings.ChildNodes.Count = 0) Then Return
@@ -137,7 +137,7 @@ Namespace Win.OLAP
             Dim ParameterNode As XmlNode
             Dim Parameter As PivotParameter
 
-            oXmlNodeListPivotParameters = MyPivotQuery.PivotParameters
+            oXmlNodeListPivotParameters = MyPivotQuery.PivotParametersNode
             If oXmlNodeListPivotParameters Is Nothing Then Return
             If oXmlNodeListPivotParameters.ChildNodes Is Nothing Then Return
             If oXmlNodeListPivotParameters.ChildNodes.Count = 0 Then Return
@@ -162,7 +162,7 @@ Namespace Win.OLAP
             Dim oNote As XmlNode
             Dim CellNote As PivotCellNote
 
-            oXmlNodeListPivotCellNotes = MyPivotQuery.PivotCellNotes
+            oXmlNodeListPivotCellNotes = MyPivotQuery.PivotCellNotesNode
             If (oXmlNodeListPivotCellNotes Is Nothing) Then Return
             If (oXmlNodeListPivotCellNotes.ChildNodes Is Nothing) Then Return
             If (oXmlNodeListPivotCellNotes.ChildNodes.Count = 0) Then Return

@@ -184,7 +184,7 @@ Namespace Win.OLAP
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Measure)) Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Olap.Data.PivotFilter)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Olap.Data.PivotFilter).Hierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Olap.Data.PivotFilter).Heirarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)) Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet)) Then
