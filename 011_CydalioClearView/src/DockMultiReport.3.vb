@@ -50,14 +50,14 @@ Partial Public Class DockMultiReport
                 ' The panel takes the cube title as its caption and uses the VisualControls mode.
                 MyPanelType = New ReportPanelType(pt.CubeTitle, pt, "PowerPanel 1", QueryUsageMode.VisualControls)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 ' The order is register, initialize, make current, execute. Execute runs only
                 ' after the source is in SheetSources and in use.
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -82,12 +82,12 @@ Partial Public Class DockMultiReport
                 ' Execute below is gated on that mode.
                 Dim MyPanelType As ReportPanelType = New ReportPanelType(seg.Caption, seg, "PowerPanel 1", QueryUsageMode.Segmentation)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -114,12 +114,12 @@ Partial Public Class DockMultiReport
                 ' gated on that mode.
                 MyPanelType = New ReportPanelType(MyTable.Caption, MyTable, "PowerPanel 1", QueryUsageMode.RankTrend)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -143,12 +143,12 @@ Partial Public Class DockMultiReport
                 ' The KPI viewer is placed in a single group, the same as the other window types.
                 MyPanelType = New ReportPanelType(kv.Caption, kv, "PowerPanel 1", QueryUsageMode.VisualControls)
 
-                MyKpi.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyKpi)
+                MyKpi.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyKpi)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -170,12 +170,12 @@ Partial Public Class DockMultiReport
 
                 Dim MyPanelType As ReportPanelType = New ReportPanelType(MySQL.Caption, MySQL, "PowerPanel 1", QueryUsageMode.VisualControls)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -196,12 +196,12 @@ Partial Public Class DockMultiReport
                 ' The web page panel takes MyString as its caption.
                 Dim MyPanelType As ReportPanelType = New ReportPanelType(MySource.MyString, MySource, "PowerPanel 1", QueryUsageMode.VisualControls)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
@@ -222,12 +222,12 @@ Partial Public Class DockMultiReport
                 Dim MyPanelType As ReportPanelType = New ReportPanelType(MyReport.CurrentReportTitle, MyReport,
                                                                          "PowerPanel 1", QueryUsageMode.VisualControls)
 
-                MyReportGroup.Panels.Add(MyPanelType)
-                MySheet.ReportGroups.Add(MyReportGroup)
+                MyReportGroup.ReportPanelTypes.Add(MyPanelType)
+                MySheet.ReportGroupTypes.Add(MyReportGroup)
                 MyReportSheets.Add(MySheet)
 
                 Dim MySheetSource As SheetSource = New SheetSource(Me, MySheet)
-                MySheetSource.SheetName = MySheet.Name
+                MySheetSource.SheetName = MySheet.Text
                 Me.SheetController.SheetSources.Add(MySheetSource)
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)

@@ -219,7 +219,7 @@ Partial Public Class DockMultiReport
             Dim MyReportDocument As CVMultiReport = Me
             NewSheetSource = New SheetSource(MyReportDocument, NewSheetType)
 
-            NewSheetSource.Name = NewSheetType.Name
+            NewSheetSource.Name = NewSheetType.Text
             Me.ReportSheet.SheetSources.Add(NewSheetSource)
             NewSheetSource.ResetPrintOptions()
             Me.ReportSheet.ReportSource = NewSheetSource

@@ -130,7 +130,7 @@ Partial Public Class DockMultiReport
                                     myPanelIm.Text = myPanelType.PanelTitle
                                 End If
 
-                                myReportGroupType.Panels.Add(myPanelType)
+                                myReportGroupType.ReportPanelTypes.Add(myPanelType)
 
                             Next
 

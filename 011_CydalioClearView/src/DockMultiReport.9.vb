@@ -92,7 +92,7 @@ Partial Public Class DockMultiReport
                                         newGroup.ReportPanels.Add(panelType)
                                     Next
 
-                                    newSheet.ReportGroups.Add(newGroup)
+                                    newSheet.ReportGroupTypes.Add(newGroup)
                                     ' The saved group's name is copied back to an unnamed
                                     ' grouping so the name comparison after saving can find
                                     ' it.

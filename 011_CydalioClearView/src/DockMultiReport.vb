@@ -209,7 +209,7 @@ Partial Public Class DockMultiReport
     End Function
     Public Overrides Function AddSheet(ByVal MyReportSheet As ReportSheetType, Optional ByVal MyShow As Boolean = False) As CVReportSheet
         Dim NewSheet As New SheetSource(Me, MyReportSheet)
-        NewSheet.Name = MyReportSheet.Name
+        NewSheet.Name = MyReportSheet.Text
         NewSheet.Text = MyReportSheet.Caption
         SheetSource.Controls.Add(NewSheet)
         NewSheet.InitialiseControls()
@@ -230,7 +230,7 @@ Partial Public Class DockMultiReport
                     ' The new sheet takes the current sheet's ReportSheetType and Name. No Text is
                     ' set here, unlike AddSheet.
                     Dim NewSheet As New SheetSource(Me, NewReportSheet)
-                    NewSheet.Name = NewReportSheet.Name
+                    NewSheet.Name = NewReportSheet.Text
                     SheetSource.Controls.Add(NewSheet)
 
                     NewSheet.InitialiseControls()
