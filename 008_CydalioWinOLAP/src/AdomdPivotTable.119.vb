@@ -301,8 +301,8 @@ Partial Public Class AdomdPivotTable
                     Next
                 End If
 
-                If Me.Properties.Count > 0 Then
-                    For Each oPivotProperty In Me.Properties
+                If Me.PivotProperties.Count > 0 Then
+                    For Each oPivotProperty In Me.PivotProperties
                         sm.PivotProperties.Add(oPivotProperty.Clone())
                     Next
                 End If

@@ -67,7 +67,7 @@ Partial Public Class AdomdPivotTable
                                                 ItemCalculatedMember = TryCast(ItemObject.Object1, CalculatedMember)
                                                 If ItemCalculatedMember IsNot Nothing Then
                                                     If String.Equals(ItemCalculatedMember.UniqueName, ItemMeasure.UniqueName) Then
-                                                        ItemMeasure.Properties.Add("Expression", GetType(String), ItemCalculatedMember.Expression)
+                                                        ItemMeasure.MemberProperties.Add("Expression", GetType(String), ItemCalculatedMember.Expression)
                                                     End If
                                                 End If
                                             End If

@@ -26,7 +26,7 @@ Partial Public Class AdomdPivotTable
 
         If MySmartTable.PivotProperties.Count > 0 Then
             For Each prop As PivotProperty In MySmartTable.PivotProperties
-                smartclone.Properties.Add(prop.Value)
+                smartclone.PivotProperties.Add(prop.Value)
             Next
         End If
 

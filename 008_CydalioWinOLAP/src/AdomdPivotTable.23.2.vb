@@ -38,9 +38,9 @@ Partial Public Class AdomdPivotTable
                             ' without error.
                             Dim hierarchy As ParserHierarchy = ParserData.Hierarchies.Item(hierarchyIdentifier.Name)
                             If Not hierarchy Is Nothing _
-                               AndAlso Not hierarchy.Properties Is Nothing _
-                               AndAlso hierarchy.Properties.Count > 0 Then
-                                Dim levelProperties As CVStrings = hierarchy.Properties
+                               AndAlso Not hierarchy.ParserMemberProperties Is Nothing _
+                               AndAlso hierarchy.ParserMemberProperties.Count > 0 Then
+                                Dim levelProperties As CVStrings = hierarchy.ParserMemberProperties
                                 If Not levelProperties Is Nothing AndAlso levelProperties.Count > 0 Then
                                     For Each propertyValue In levelProperties
                                         ' Properties are shown in the order the hierarchy
@@ -63,9 +63,9 @@ Partial Public Class AdomdPivotTable
                         If Not ExcludeHierarchy(hierarchyIdentifier.Name) Then
                             Dim hierarchy As ParserHierarchy = ParserData.Hierarchies.Item(hierarchyIdentifier.Name)
                             If Not hierarchy Is Nothing AndAlso _
-                               Not hierarchy.Properties Is Nothing AndAlso _
-                               hierarchy.Properties.Count > 0 Then
-                                Dim levelProperties As CVStrings = hierarchy.Properties
+                               Not hierarchy.ParserMemberProperties Is Nothing AndAlso _
+                               hierarchy.ParserMemberProperties.Count > 0 Then
+                                Dim levelProperties As CVStrings = hierarchy.ParserMemberProperties
                                 If Not levelProperties Is Nothing AndAlso levelProperties.Count > 0 Then
                                     For Each propertyValue In levelProperties
                                         DisplayMemberProperty(hierarchy, propertyValue, PivotAxisIndex.Column, cellDataStyle)
@@ -86,9 +86,9 @@ Partial Public Class AdomdPivotTable
                         If Not ExcludeHierarchy(hierarchyIdentifier.Name) Then
                             Dim hierarchy As ParserHierarchy = ParserData.Hierarchies.Item(hierarchyIdentifier.Name)
                             If Not hierarchy Is Nothing AndAlso _
-                               Not hierarchy.Properties Is Nothing AndAlso _
-                               hierarchy.Properties.Count > 0 Then
-                                Dim levelProperties As CVStrings = hierarchy.Properties
+                               Not hierarchy.ParserMemberProperties Is Nothing AndAlso _
+                               hierarchy.ParserMemberProperties.Count > 0 Then
+                                Dim levelProperties As CVStrings = hierarchy.ParserMemberProperties
                                 If Not levelProperties Is Nothing AndAlso levelProperties.Count > 0 Then
                                     For Each propertyValue In levelProperties
                                         DisplayMemberProperty(hierarchy, propertyValue, PivotAxisIndex.Column, cellDataStyle)
@@ -109,9 +109,9 @@ Partial Public Class AdomdPivotTable
                         If Not ExcludeHierarchy(hierarchyIdentifier.Name) Then
                             Dim hierarchy As ParserHierarchy = ParserData.Hierarchies.Item(hierarchyIdentifier.Name)
                             If Not hierarchy Is Nothing AndAlso _
-                               Not hierarchy.Properties Is Nothing AndAlso _
-                               hierarchy.Properties.Count > 0 Then
-                                Dim levelProperties As CVStrings = hierarchy.Properties
+                               Not hierarchy.ParserMemberProperties Is Nothing AndAlso _
+                               hierarchy.ParserMemberProperties.Count > 0 Then
+                                Dim levelProperties As CVStrings = hierarchy.ParserMemberProperties
                                 If Not levelProperties Is Nothing AndAlso levelProperties.Count > 0 Then
                                     For Each propertyValue In levelProperties
                                         DisplayMemberProperty(hierarchy, propertyValue, PivotAxisIndex.Row, cellDataStyle)

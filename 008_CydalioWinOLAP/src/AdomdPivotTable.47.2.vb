@@ -485,7 +485,7 @@ Partial Public Class AdomdPivotTable
                                 For Each vWithMember In Me.WithMembers
                                     If vWithMember.UniqueName = vMember.UniqueName Then
                                         vFilter.IsCalculated = True
-                                        vMember.Properties.Add("Expression", GetType(String), vWithMember.Expression)
+                                        vMember.MemberProperties.Add("Expression", GetType(String), vWithMember.Expression)
                                     End If
                                 Next
                             End If

@@ -101,7 +101,7 @@ Partial Public Class AdomdPivotTable
                                     '*********************************************
                                     ' Number of Children
                                     '*********************************************
-                                    NewRowMember.Properties.Add("ChildCount", GetType(Long), ThisRowMember.ChildCount)
+                                    NewRowMember.MemberProperties.Add("ChildCount", GetType(Long), ThisRowMember.ChildCount)
 
                                     MyMembers.Add(NewRowMember)
 
@@ -177,7 +177,7 @@ Partial Public Class AdomdPivotTable
                                     '*********************************************
                                     ' Number of Children
                                     '*********************************************
-                                    NewColumnMember.Properties.Add("ChildCount", GetType(Long), ThisColumnMember.ChildCount)
+                                    NewColumnMember.MemberProperties.Add("ChildCount", GetType(Long), ThisColumnMember.ChildCount)
 
                                     MyMembers.Add(NewColumnMember)
 

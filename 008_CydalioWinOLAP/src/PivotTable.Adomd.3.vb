@@ -205,12 +205,12 @@ Partial Public Class AdomdPivotTable
                 Try
                     ' An empty Properties collection leaves the existing properties node as it
                     ' is, not cleared.
-                    If Me.Properties.Count > 0 Then
+                    If Me.PivotProperties.Count > 0 Then
                         Dim MyPropertiesNode As XmlNode = MyMdxQuery.GetPropertiesNode()
 
                         If MyPropertiesNode IsNot Nothing Then
                             MyPropertiesNode.RemoveAll()
-                            For Each MyPropertyCell As PivotProperty In Me.Properties
+                            For Each MyPropertyCell As PivotProperty In Me.PivotProperties
                                 Dim MyPropertyNode As XmlElement = MyMdxQuery.Metadata.CreateNode(DirectCast(MyPropertiesNode, XmlElement), "Property")
                                 If MyPropertyNode Is Nothing Then Continue For
                                 ' Each property is stored as its ToString text. An empty
