@@ -83,13 +83,13 @@ Namespace Win.OLAP
                         ' Every parent hierarchy must come from the query's catalog, connection
                         ' and cube; a single mismatch reports the whole set as present.
                         For Each CurrentHierarchy In MySet.Heirarchies
-                            If Not String.Equals(CurrentHierarchy.ParentCatalog.Name.ToUpper(), Me.ParserBuilder.Cube.ParentCatalog.Name.ToUpper()) Then
+                            If Not String.Equals(CurrentHierarchy.Database.Name.ToUpper(), Me.ParserBuilder.Cube.Database.Name.ToUpper()) Then
                                 Return True
                             End If
-                            If Not String.Equals(CurrentHierarchy.ParentConnection.Name.ToUpper(), Me.ParserBuilder.Cube.ParentConnection.Name.ToUpper()) Then
+                            If Not String.Equals(CurrentHierarchy.Server.Name.ToUpper(), Me.ParserBuilder.Cube.Server.Name.ToUpper()) Then
                                 Return True
                             End If
-                            If Not String.Equals(CurrentHierarchy.ParentCube.Name.ToUpper(), Me.ParserBuilder.Cube.Name.ToUpper()) Then
+                            If Not String.Equals(CurrentHierarchy.Cube.Name.ToUpper(), Me.ParserBuilder.Cube.Name.ToUpper()) Then
                                 Return True
                             End If
                         Next
@@ -111,15 +111,15 @@ Namespace Win.OLAP
 
             ' Names are compared upper-cased, so "Sales" and "SALES" are treated as the same
             ' catalog.
-            If Not String.Equals(MyHierarchy.ParentCatalog.Name.ToUpper(), Me.ParserBuilder.Cube.ParentCatalog.Name.ToUpper()) Then
+            If Not String.Equals(MyHierarchy.Database.Name.ToUpper(), Me.ParserBuilder.Cube.Database.Name.ToUpper()) Then
                 Return True
             End If
 
-            If Not String.Equals(MyHierarchy.ParentConnection.Name.ToUpper(), Me.ParserBuilder.Cube.ParentConnection.Name.ToUpper()) Then
+            If Not String.Equals(MyHierarchy.Server.Name.ToUpper(), Me.ParserBuilder.Cube.Server.Name.ToUpper()) Then
                 Return True
             End If
 
-            If Not String.Equals(MyHierarchy.ParentCube.Name.ToUpper(), Me.ParserBuilder.Cube.Name.ToUpper()) Then
+            If Not String.Equals(MyHierarchy.Cube.Name.ToUpper(), Me.ParserBuilder.Cube.Name.ToUpper()) Then
                 Return True
             End If
 
