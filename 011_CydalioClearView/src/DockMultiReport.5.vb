@@ -134,7 +134,7 @@ Partial Public Class DockMultiReport
 
                             Next
 
-                            mySheet.Groups.Add(myReportGroupType)
+                            mySheet.ReportGroupTypes.Add(myReportGroupType)
 
                             ' An untitled viewer takes the group title, so that group matching
                             ' later in this method sees a non-empty name.

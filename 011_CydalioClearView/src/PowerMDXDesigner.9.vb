@@ -155,9 +155,9 @@ Partial Public Class PowerMDXDesigner
                     mxGroup = New ReportGroupType("Group 1")
                     mxPanel = New ReportPanelType(QueryTypeEnum.MDXMatrix, mvarDataSource, "PowerPanel 1", QueryUsageMode.Default)
 
-                    mxGroup.Panels.Add(mxPanel)
+                    mxGroup.ReportPanelTypes.Add(mxPanel)
 
-                    mxSheet.Groups.Add(mxGroup)
+                    mxSheet.ReportGroupTypes.Add(mxGroup)
 
                     mxReport.Add(mxSheet)
 

@@ -69,7 +69,7 @@ Partial Public Class PowerPanels
             ' Each sheet holds exactly one group with one pivot panel.
             Dim group As ReportGroupType = New ReportGroupType("Group 1")
             Dim panel_A As New ReportPanelType(QueryTypeEnum.Pivot, pane, "A Segment", QueryUsageMode.Normal)
-            group.Panels.Add(panel_A)
+            group.ReportPanelTypes.Add(panel_A)
             ws_ABC_Segment.ReportGroups.Add(group)
 
             Reports.Add(ws_ABC_Segment)
@@ -92,7 +92,7 @@ Partial Public Class PowerPanels
             Dim groupb As ReportGroupType = New ReportGroupType("Group 1")
             Dim panel_A1 As New ReportPanelType(QueryTypeEnum.Pivot, paneA, "B Segment", QueryUsageMode.Normal)
 
-            groupb.Panels.Add(panel_A1)
+            groupb.ReportPanelTypes.Add(panel_A1)
             ws_A_Segment.ReportGroups.Add(groupb)
             Reports.Add(ws_A_Segment)
         End If
@@ -112,7 +112,7 @@ Partial Public Class PowerPanels
             ws_B_Segment = New ReportSheetType("C Segment", source.GetType.Name)
             Dim groupc As ReportGroupType = New ReportGroupType("Group 1")
             Dim panel_A2 As New ReportPanelType(QueryTypeEnum.Pivot, paneB, "C Segment", QueryUsageMode.Normal)
-            groupc.Panels.Add(panel_A2)
+            groupc.ReportPanelTypes.Add(panel_A2)
             ws_B_Segment.ReportGroups.Add(groupc)
             Reports.Add(ws_B_Segment)
         End If

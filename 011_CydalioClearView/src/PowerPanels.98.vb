@@ -152,10 +152,10 @@ Partial Public Class PowerPanels
 
             A_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocA, "A Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-            a_Crit_Group.Panels.Add(A_Crit_Panel_Member)
+            a_Crit_Group.ReportPanelTypes.Add(A_Crit_Panel_Member)
             ' The panel goes into the group first, and the group then goes into the sheet. Only
             ' then is the sheet added to the list.
-            A_Crit_Sheet_Member.Groups.Add(a_Crit_Group)
+            A_Crit_Sheet_Member.ReportGroupTypes.Add(a_Crit_Group)
 
             oSheetTypes.Add(A_Crit_Sheet_Member)
 
@@ -181,8 +181,8 @@ Partial Public Class PowerPanels
 
             B_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocB, "B Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-            b_Crit_Group.Panels.Add(B_Crit_Panel_Member)
-            B_Crit_Sheet_Member.Groups.Add(b_Crit_Group)
+            b_Crit_Group.ReportPanelTypes.Add(B_Crit_Panel_Member)
+            B_Crit_Sheet_Member.ReportGroupTypes.Add(b_Crit_Group)
 
             oSheetTypes.Add(B_Crit_Sheet_Member)
 
@@ -207,8 +207,8 @@ Partial Public Class PowerPanels
 
             C_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocC, "C Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-            c_Crit_Group.Panels.Add(C_Crit_Panel_Member)
-            C_Crit_Sheet_Member.Groups.Add(c_Crit_Group)
+            c_Crit_Group.ReportPanelTypes.Add(C_Crit_Panel_Member)
+            C_Crit_Sheet_Member.ReportGroupTypes.Add(c_Crit_Group)
 
             oSheetTypes.Add(C_Crit_Sheet_Member)
 
@@ -239,8 +239,8 @@ Partial Public Class PowerPanels
 
                 D_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocD, "D Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                d_Crit_Group.Panels.Add(D_Crit_Panel_Member)
-                D_Crit_Sheet_Member.Groups.Add(d_Crit_Group)
+                d_Crit_Group.ReportPanelTypes.Add(D_Crit_Panel_Member)
+                D_Crit_Sheet_Member.ReportGroupTypes.Add(d_Crit_Group)
 
                 oSheetTypes.Add(D_Crit_Sheet_Member)
 
@@ -270,8 +270,8 @@ Partial Public Class PowerPanels
 
                 E_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocE, "E Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                e_Crit_Group.Panels.Add(E_Crit_Panel_Member)
-                E_Crit_Sheet_Member.Groups.Add(e_Crit_Group)
+                e_Crit_Group.ReportPanelTypes.Add(E_Crit_Panel_Member)
+                E_Crit_Sheet_Member.ReportGroupTypes.Add(e_Crit_Group)
 
                 oSheetTypes.Add(E_Crit_Sheet_Member)
 
@@ -300,8 +300,8 @@ Partial Public Class PowerPanels
 
                 F_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocF, "F Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                f_Crit_Group.Panels.Add(F_Crit_Panel_Member)
-                F_Crit_Sheet_Member.Groups.Add(f_Crit_Group)
+                f_Crit_Group.ReportPanelTypes.Add(F_Crit_Panel_Member)
+                F_Crit_Sheet_Member.ReportGroupTypes.Add(f_Crit_Group)
 
                 oSheetTypes.Add(F_Crit_Sheet_Member)
 
@@ -329,8 +329,8 @@ Partial Public Class PowerPanels
 
                 G_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocG, "G Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                g_Crit_Group.Panels.Add(G_Crit_Panel_Member)
-                G_Crit_Sheet_Member.Groups.Add(g_Crit_Group)
+                g_Crit_Group.ReportPanelTypes.Add(G_Crit_Panel_Member)
+                G_Crit_Sheet_Member.ReportGroupTypes.Add(g_Crit_Group)
 
                 oSheetTypes.Add(G_Crit_Sheet_Member)
 
@@ -359,8 +359,8 @@ Partial Public Class PowerPanels
 
                 H_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocH, "H Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                h_Crit_Group.Panels.Add(H_Crit_Panel_Member)
-                H_Crit_Sheet_Member.Groups.Add(h_Crit_Group)
+                h_Crit_Group.ReportPanelTypes.Add(H_Crit_Panel_Member)
+                H_Crit_Sheet_Member.ReportGroupTypes.Add(h_Crit_Group)
 
                 oSheetTypes.Add(H_Crit_Sheet_Member)
 
@@ -389,8 +389,8 @@ Partial Public Class PowerPanels
 
                 I_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocI, "I Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                i_Crit_Group.Panels.Add(I_Crit_Panel_Member)
-                I_Crit_Sheet_Member.Groups.Add(i_Crit_Group)
+                i_Crit_Group.ReportPanelTypes.Add(I_Crit_Panel_Member)
+                I_Crit_Sheet_Member.ReportGroupTypes.Add(i_Crit_Group)
 
                 oSheetTypes.Add(I_Crit_Sheet_Member)
 
@@ -419,8 +419,8 @@ Partial Public Class PowerPanels
 
                 J_Crit_Panel_Member = New Solutions.ReportPanelType(Solutions.QueryTypeEnum.PIVOT, ocJ, "J Segment", Solutions.QueryUsageMode.PIVOTVIEW)
 
-                j_Crit_Group.Panels.Add(J_Crit_Panel_Member)
-                J_Crit_Sheet_Member.Groups.Add(j_Crit_Group)
+                j_Crit_Group.ReportPanelTypes.Add(J_Crit_Panel_Member)
+                J_Crit_Sheet_Member.ReportGroupTypes.Add(j_Crit_Group)
 
                 oSheetTypes.Add(J_Crit_Sheet_Member)
 

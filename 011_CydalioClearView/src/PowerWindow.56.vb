@@ -147,8 +147,8 @@ Partial Public Class PowerWindow
                     MySheet = New ReportSheetType("Sheet 1", Me.DefaultSettings.WebSheetLayout)
                     MyGroup = New ReportGroupType("Group 1")
                     MyPanel = New ReportPanelType(QueryTypeEnum.WebPage, Nothing, "PowerPanel 1", QueryUsageMode.Normal)
-                    MyGroup.Panels.Add(MyPanel)
-                    MySheet.Groups.Add(MyGroup)
+                    MyGroup.ReportPanelTypes.Add(MyPanel)
+                    MySheet.ReportGroupTypes.Add(MyGroup)
                     MySheets.Add(MySheet)
                     ' The panel keeps its default caption when the action has no caption.
                     If Not String.IsNullOrEmpty(MyAction.Caption) Then
@@ -183,8 +183,8 @@ Partial Public Class PowerWindow
             MySheet1 = New ReportSheetType("Sheet 1", Me.DefaultSettings.ReportSheetLayout)
             MyGroup1 = New ReportGroupType("Group 1")
             MyPanel1 = New ReportPanelType(QueryTypeEnum.ReportingServices, Nothing, "PowerPanel 1", QueryUsageMode.Normal)
-            MyGroup1.Panels.Add(MyPanel1)
-            MySheet1.Groups.Add(MyGroup1)
+            MyGroup1.ReportPanelTypes.Add(MyPanel1)
+            MySheet1.ReportGroupTypes.Add(MyGroup1)
             MySheets1.Add(MySheet1)
             If Not String.IsNullOrEmpty(MyReport.Name) Then
                 MyPanel1.Caption = MyReport.Name

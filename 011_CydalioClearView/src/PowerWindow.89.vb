@@ -128,8 +128,8 @@ Partial Public Class PowerWindow
             ' sheets because every sheet holds its own group.
             MyGroup = New ReportGroupType("Group 1")
             MyPanel = New ReportPanelType(QueryTypeEnum.Pivot, MyPivotData_A, "A Segment")
-            MyGroup.Panels.Add(MyPanel)
-            MySheet.Groups.Add(MyGroup)
+            MyGroup.ReportPanelTypes.Add(MyPanel)
+            MySheet.ReportGroupTypes.Add(MyGroup)
             MySheets.Add(MySheet)
         End If
 
@@ -148,8 +148,8 @@ Partial Public Class PowerWindow
             MySheet1 = New ReportSheetType("B Segment", DS.Connection.Name)
             MyGroup1 = New ReportGroupType("Group 1")
             MyPanel1 = New ReportPanelType(QueryTypeEnum.Pivot, MyPivotData_B, "B Segment")
-            MyGroup1.Panels.Add(MyPanel1)
-            MySheet1.Groups.Add(MyGroup1)
+            MyGroup1.ReportPanelTypes.Add(MyPanel1)
+            MySheet1.ReportGroupTypes.Add(MyGroup1)
             MySheets.Add(MySheet1)
         End If
 
@@ -167,8 +167,8 @@ Partial Public Class PowerWindow
             MySheet2 = New ReportSheetType("C Segment", DS.Connection.Name)
             MyGroup2 = New ReportGroupType("Group 1")
             MyPanel2 = New ReportPanelType(QueryTypeEnum.Pivot, MyPivotData_C, "C Segment")
-            MyGroup2.Panels.Add(MyPanel2)
-            MySheet2.Groups.Add(MyGroup2)
+            MyGroup2.ReportPanelTypes.Add(MyPanel2)
+            MySheet2.ReportGroupTypes.Add(MyGroup2)
             MySheets.Add(MySheet2)
         End If
 

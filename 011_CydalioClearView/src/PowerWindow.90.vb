@@ -192,8 +192,8 @@ Partial Public Class PowerWindow
             prAs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvAs_Expected, "A Segment", QueryUsageMode.QueryForTable)
             ' Panel, then group, then sheet: each sheet has exactly one group, and each group
             ' has exactly one panel.
-            pgAs_Expected.Panels.Add(prAs_Expected)
-            rtAs_Expected.Groups.Add(pgAs_Expected)
+            pgAs_Expected.ReportPanelTypes.Add(prAs_Expected)
+            rtAs_Expected.ReportGroupTypes.Add(pgAs_Expected)
             objreporttypes.Add(rtAs_Expected)
         End If
 
@@ -205,8 +205,8 @@ Partial Public Class PowerWindow
             rtBs_Expected = New ReportSheetType("B Segment", mydatasource.Connection.ConnectionName)
             pgBs_Expected = New ReportGroupType("Group 1")
             prBs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvBs_Expected, "B Segment", QueryUsageMode.QueryForTable)
-            pgBs_Expected.Panels.Add(prBs_Expected)
-            rtBs_Expected.Groups.Add(pgBs_Expected)
+            pgBs_Expected.ReportPanelTypes.Add(prBs_Expected)
+            rtBs_Expected.ReportGroupTypes.Add(pgBs_Expected)
             objreporttypes.Add(rtBs_Expected)
         End If
 
@@ -218,8 +218,8 @@ Partial Public Class PowerWindow
             rtCs_Expected = New ReportSheetType("C Segment", mydatasource.Connection.ConnectionName)
             pgCs_Expected = New ReportGroupType("Group 1")
             prCs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvCs_Expected, "C Segment", QueryUsageMode.QueryForTable)
-            pgCs_Expected.Panels.Add(prCs_Expected)
-            rtCs_Expected.Groups.Add(pgCs_Expected)
+            pgCs_Expected.ReportPanelTypes.Add(prCs_Expected)
+            rtCs_Expected.ReportGroupTypes.Add(pgCs_Expected)
             objreporttypes.Add(rtCs_Expected)
         End If
 
@@ -236,8 +236,8 @@ Partial Public Class PowerWindow
                 rtDs_Expected = New ReportSheetType("D Segment", mydatasource.Connection.ConnectionName)
                 pgDs_Expected = New ReportGroupType("Group 1")
                 prDs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvDs_Expected, "D Segment", QueryUsageMode.QueryForTable)
-                pgDs_Expected.Panels.Add(prDs_Expected)
-                rtDs_Expected.Groups.Add(pgDs_Expected)
+                pgDs_Expected.ReportPanelTypes.Add(prDs_Expected)
+                rtDs_Expected.ReportGroupTypes.Add(pgDs_Expected)
                 objreporttypes.Add(rtDs_Expected)
             End If
         End If
@@ -251,8 +251,8 @@ Partial Public Class PowerWindow
                 rtEs_Expected = New ReportSheetType("E Segment", mydatasource.Connection.ConnectionName)
                 pgEs_Expected = New ReportGroupType("Group 1")
                 prEs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvEs_Expected, "E Segment", QueryUsageMode.QueryForTable)
-                pgEs_Expected.Panels.Add(prEs_Expected)
-                rtEs_Expected.Groups.Add(pgEs_Expected)
+                pgEs_Expected.ReportPanelTypes.Add(prEs_Expected)
+                rtEs_Expected.ReportGroupTypes.Add(pgEs_Expected)
                 objreporttypes.Add(rtEs_Expected)
             End If
         End If
@@ -266,8 +266,8 @@ Partial Public Class PowerWindow
                 rtFs_Expected = New ReportSheetType("F Segment", mydatasource.Connection.ConnectionName)
                 pgFs_Expected = New ReportGroupType("Group 1")
                 prFs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvFs_Expected, "F Segment", QueryUsageMode.QueryForTable)
-                pgFs_Expected.Panels.Add(prFs_Expected)
-                rtFs_Expected.Groups.Add(pgFs_Expected)
+                pgFs_Expected.ReportPanelTypes.Add(prFs_Expected)
+                rtFs_Expected.ReportGroupTypes.Add(pgFs_Expected)
                 objreporttypes.Add(rtFs_Expected)
             End If
         End If
@@ -281,8 +281,8 @@ Partial Public Class PowerWindow
                 rtGs_Expected = New ReportSheetType("G Segment", mydatasource.Connection.ConnectionName)
                 pgGs_Expected = New ReportGroupType("Group 1")
                 prGs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvGs_Expected, "G Segment", QueryUsageMode.QueryForTable)
-                pgGs_Expected.Panels.Add(prGs_Expected)
-                rtGs_Expected.Groups.Add(pgGs_Expected)
+                pgGs_Expected.ReportPanelTypes.Add(prGs_Expected)
+                rtGs_Expected.ReportGroupTypes.Add(pgGs_Expected)
                 objreporttypes.Add(rtGs_Expected)
             End If
         End If
@@ -296,8 +296,8 @@ Partial Public Class PowerWindow
                 rtHs_Expected = New ReportSheetType("H Segment", mydatasource.Connection.ConnectionName)
                 pgHs_Expected = New ReportGroupType("Group 1")
                 prHs_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvHs_Expected, "H Segment", QueryUsageMode.QueryForTable)
-                pgHs_Expected.Panels.Add(prHs_Expected)
-                rtHs_Expected.Groups.Add(pgHs_Expected)
+                pgHs_Expected.ReportPanelTypes.Add(prHs_Expected)
+                rtHs_Expected.ReportGroupTypes.Add(pgHs_Expected)
                 objreporttypes.Add(rtHs_Expected)
             End If
         End If
@@ -311,8 +311,8 @@ Partial Public Class PowerWindow
                 rtIv_Expected = New ReportSheetType("I Segment", mydatasource.Connection.ConnectionName)
                 pgIv_Expected = New ReportGroupType("Group 1")
                 prIv_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvIv_Expected, "I Segment", QueryUsageMode.QueryForTable)
-                pgIv_Expected.Panels.Add(prIv_Expected)
-                rtIv_Expected.Groups.Add(pgIv_Expected)
+                pgIv_Expected.ReportPanelTypes.Add(prIv_Expected)
+                rtIv_Expected.ReportGroupTypes.Add(pgIv_Expected)
                 objreporttypes.Add(rtIv_Expected)
             End If
         End If
@@ -326,8 +326,8 @@ Partial Public Class PowerWindow
                 rtJv_Expected = New ReportSheetType("J Segment", mydatasource.Connection.ConnectionName)
                 pgJv_Expected = New ReportGroupType("Group 1")
                 prJv_Expected = New ReportPanelType(QueryTypeEnum.MDX, pvJv_Expected, "J Segment", QueryUsageMode.QueryForTable)
-                pgJv_Expected.Panels.Add(prJv_Expected)
-                rtJv_Expected.Groups.Add(pgJv_Expected)
+                pgJv_Expected.ReportPanelTypes.Add(prJv_Expected)
+                rtJv_Expected.ReportGroupTypes.Add(pgJv_Expected)
                 objreporttypes.Add(rtJv_Expected)
             End If
         End If

@@ -138,7 +138,7 @@ Partial Public Class PowerWindow
 
             ' A and B go into Group 1, while C and All Segments go into Group 2.
             myPanel_A = New ReportPanelType(QueryTypeEnum.DistributionByGroup, myPivot_A, "A Segment", QueryUsageMode.Normal)
-            myGroup1.Panels.Add(myPanel_A)
+            myGroup1.ReportPanelTypes.Add(myPanel_A)
 
         End If
 
@@ -155,7 +155,7 @@ Partial Public Class PowerWindow
             myPivot_B.DataSource = myDataSource
 
             myPanel_B = New ReportPanelType(QueryTypeEnum.DistributionByGroup, myPivot_B, "B Segment", QueryUsageMode.Normal)
-            myGroup1.Panels.Add(myPanel_B)
+            myGroup1.ReportPanelTypes.Add(myPanel_B)
 
         End If
 
@@ -172,7 +172,7 @@ Partial Public Class PowerWindow
             myPivot_C.DataSource = myDataSource
 
             myPanel_C = New ReportPanelType(QueryTypeEnum.DistributionByGroup, myPivot_C, "C Segment", QueryUsageMode.Normal)
-            myGroup2.Panels.Add(myPanel_C)
+            myGroup2.ReportPanelTypes.Add(myPanel_C)
 
         End If
 
@@ -193,23 +193,23 @@ Partial Public Class PowerWindow
             myPivot_All.DataSource = myDataSource
 
             myPanel_All = New ReportPanelType(QueryTypeEnum.DistributionByGroup, myPivot_All, "All Segments", QueryUsageMode.Normal)
-            myGroup2.Panels.Add(myPanel_All)
+            myGroup2.ReportPanelTypes.Add(myPanel_All)
 
         End If
 
         '==============================================================================
 
-        If myGroup1.Panels.Count > 0 Then
-            mySheet.Groups.Add(myGroup1)
+        If myGroup1.ReportPanelTypes.Count > 0 Then
+            mySheet.ReportGroupTypes.Add(myGroup1)
         End If
 
         ' Groups with no panels are left off the sheet, so a group appears only if at least
         ' one of its two queries was non-empty.
-        If myGroup2.Panels.Count > 0 Then
-            mySheet.Groups.Add(myGroup2)
+        If myGroup2.ReportPanelTypes.Count > 0 Then
+            mySheet.ReportGroupTypes.Add(myGroup2)
         End If
 
-        If mySheet.Groups.Count > 0 Then
+        If mySheet.ReportGroupTypes.Count > 0 Then
             mySheets.Add(mySheet)
         End If
 

@@ -456,17 +456,17 @@ Partial Public Class PowerWindow
 
         ' Groups are added in order, so their position on the sheet follows Group 1 to Group 4. An
         ' empty group is skipped rather than shown blank.
-        If MyGroupA.Panels.Count > 0 Then MyReportSheet.Groups.Add(MyGroupA)
+        If MyGroupA.ReportPanelTypes.Count > 0 Then MyReportSheet.ReportGroupTypes.Add(MyGroupA)
 
-        If MyGroupB.Panels.Count > 0 Then MyReportSheet.Groups.Add(MyGroupB)
+        If MyGroupB.ReportPanelTypes.Count > 0 Then MyReportSheet.ReportGroupTypes.Add(MyGroupB)
 
-        If MyGroupC.Panels.Count > 0 Then MyReportSheet.Groups.Add(MyGroupC)
+        If MyGroupC.ReportPanelTypes.Count > 0 Then MyReportSheet.ReportGroupTypes.Add(MyGroupC)
 
-        If MyGroupD.Panels.Count > 0 Then MyReportSheet.Groups.Add(MyGroupD)
+        If MyGroupD.ReportPanelTypes.Count > 0 Then MyReportSheet.ReportGroupTypes.Add(MyGroupD)
 
         ' The sheet is registered only if at least one group made it onto it. For values 0 to 7 it
         ' always does, because every layout fills Group 1 with at least two panels.
-        If MyReportSheet.Groups.Count > 0 Then MyReportTypes.Add(MyReportSheet)
+        If MyReportSheet.ReportGroupTypes.Count > 0 Then MyReportTypes.Add(MyReportSheet)
 
         ' With no sheet, nothing is created or docked and the current report stays active.
         If MyReportTypes.Count > 0 Then

@@ -386,14 +386,14 @@ Partial Public Class PowerWindow
 
         ' Groups are added in fixed order from Group 1 to Group 4. Groups with no panels are
         ' skipped, so the sheet never holds an empty group.
-        If Chaptes.Panels.Count > 0 Then MySheet.Groups.Add(Chaptes)
-        If GroupA.Panels.Count > 0 Then MySheet.Groups.Add(GroupA)
-        If GroupB.Panels.Count > 0 Then MySheet.Groups.Add(GroupB)
-        If GroupC.Panels.Count > 0 Then MySheet.Groups.Add(GroupC)
+        If Chaptes.ReportPanelTypes.Count > 0 Then MySheet.ReportGroupTypes.Add(Chaptes)
+        If GroupA.ReportPanelTypes.Count > 0 Then MySheet.ReportGroupTypes.Add(GroupA)
+        If GroupB.ReportPanelTypes.Count > 0 Then MySheet.ReportGroupTypes.Add(GroupB)
+        If GroupC.ReportPanelTypes.Count > 0 Then MySheet.ReportGroupTypes.Add(GroupC)
 
         ' When no group has a panel, which happens for a simulation type outside 0 to 7, the
         ' sheet is dropped.
-        If MySheet.Groups.Count > 0 Then MySheets.Add(MySheet)
+        If MySheet.ReportGroupTypes.Count > 0 Then MySheets.Add(MySheet)
 
 #End Region
 
