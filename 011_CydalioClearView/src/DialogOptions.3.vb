@@ -21,33 +21,33 @@ Partial Public Class DialogOptions
             ' instances. If nothing is selected or no item matches, the scheme stays as it is and
             ' the flag stays False.
             Case cboColorSchema.SelectedItem Is itmColorScheduler1
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler1 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler1
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler1 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler1
                     lblnColorSchemaChanged = True
                 End If
             Case cboColorSchema.SelectedItem Is itmColorScheduler2
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler2 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler2
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler2 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler2
                     lblnColorSchemaChanged = True
                 End If
             Case cboColorSchema.SelectedItem Is itmColorScheduler3
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler3 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler3
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler3 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler3
                     lblnColorSchemaChanged = True
                 End If
             Case cboColorSchema.SelectedItem Is itmColorScheduler4
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler4 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler4
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler4 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler4
                     lblnColorSchemaChanged = True
                 End If
             Case cboColorSchema.SelectedItem Is itmColorScheduler5
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler5 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler5
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler5 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler5
                     lblnColorSchemaChanged = True
                 End If
             Case cboColorSchema.SelectedItem Is itmColorScheduler6
-                If Me.mfrmMain.ColorSchema <> ColorSchemaEnum.Scheduler6 Then
-                    Me.mfrmMain.ColorSchema = ColorSchemaEnum.Scheduler6
+                If Me.mvarCaller.ColorSchema <> ColorSchemaEnum.Scheduler6 Then
+                    Me.mvarCaller.ColorSchema = ColorSchemaEnum.Scheduler6
                     lblnColorSchemaChanged = True
                 End If
         End Select
@@ -56,16 +56,16 @@ Partial Public Class DialogOptions
         ' already active skips this call. The flag keeps it to one call however the selection was
         ' matched.
         If lblnColorSchemaChanged Then
-            Me.mfrmMain.ColorSchemas.SetGlobalColorSchemas(Me.mfrmMain.ColorSchema)
+            Me.mvarCaller.ColorSchemas.SetGlobalColorSchemas(Me.mvarCaller.ColorSchema)
         End If
 
         'ribbon preferences
-        If chkShowQuickAccess.Checked <> Me.mfrmMain.ShowQuickAccess Then
-            Me.mfrmMain.ShowQuickAccess = chkShowQuickAccess.Checked
+        If chkShowQuickAccess.Checked <> Me.mvarCaller.ShowQuickAccess Then
+            Me.mvarCaller.ShowQuickAccess = chkShowQuickAccess.Checked
         End If
 
-        If chkGroupLabelsVisible.Checked <> Me.mfrmMain.TabGroupNamesVisible Then
-            Me.mfrmMain.TabGroupNamesVisible = chkGroupLabelsVisible.Checked
+        If chkGroupLabelsVisible.Checked <> Me.mvarCaller.TabGroupNamesVisible Then
+            Me.mvarCaller.TabGroupNamesVisible = chkGroupLabelsVisible.Checked
         End If
 
         'Ribbon Tab Alignment
@@ -73,85 +73,85 @@ Partial Public Class DialogOptions
             ' Select Case True takes the first checked button. If none is checked, the tab
             ' alignment is left as it was.
             Case Me.radTabTop.Checked
-                Me.mfrmMain.TabAlignment = TabAlignment.Top
+                Me.mvarCaller.MainTabAlignment = TabAlignment.Top
             Case radTabBottom.Checked
-                Me.mfrmMain.TabAlignment = TabAlignment.Bottom
+                Me.mvarCaller.MainTabAlignment = TabAlignment.Bottom
             Case radTabLeft.Checked
-                Me.mfrmMain.TabAlignment = TabAlignment.Left
+                Me.mvarCaller.MainTabAlignment = TabAlignment.Left
             Case radTabRight.Checked
-                Me.mfrmMain.TabAlignment = TabAlignment.Right
+                Me.mvarCaller.MainTabAlignment = TabAlignment.Right
         End Select
 
         ' Unlike the other ribbon options, this is assigned every time, even when unchanged.
-        Me.mfrmMain.TabScrollButtonsVisible = chkTabScrollButtonsVisible.Checked
+        Me.mvarCaller.TabScrollButtonsVisible = chkTabScrollButtonsVisible.Checked
 
         'Applicate Language changed
-        If Me.cboLanguage.SelectedItem IsNot Nothing Then
+        If Me.cboLanguages.SelectedItem IsNot Nothing Then
             Select Case True
                 ' The language is assigned even when it equals the current one. An item not listed
                 ' here leaves the language unchanged.
-                Case Me.cboLanguage.SelectedItem Is itmLanguageEnglish
-                    Me.mfrmMain.Language = LanguageEnum.English
-                Case Me.cboLanguage.SelectedItem Is itmLanguageArabic
-                    Me.mfrmMain.Language = LanguageEnum.Arabic
-                Case Me.cboLanguage.SelectedItem Is itmLanguageBulgarian
-                    Me.mfrmMain.Language = LanguageEnum.Bulgarian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageChinese
-                    Me.mfrmMain.Language = LanguageEnum.Chinese
-                Case Me.cboLanguage.SelectedItem Is itmLanguageCroatian
-                    Me.mfrmMain.Language = LanguageEnum.Croatian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageCzech
-                    Me.mfrmMain.Language = LanguageEnum.Czech
-                Case Me.cboLanguage.SelectedItem Is itmLanguageDanish
-                    Me.mfrmMain.Language = LanguageEnum.Danish
-                Case Me.cboLanguage.SelectedItem Is itmLanguageDutch
-                    Me.mfrmMain.Language = LanguageEnum.Dutch
-                Case Me.cboLanguage.SelectedItem Is itmLanguageFinnish
-                    Me.mfrmMain.Language = LanguageEnum.Finnish
-                Case Me.cboLanguage.SelectedItem Is itmLanguageFrench
-                    Me.mfrmMain.Language = LanguageEnum.French
-                Case Me.cboLanguage.SelectedItem Is itmLanguageGerman
-                    Me.mfrmMain.Language = LanguageEnum.German
-                Case Me.cboLanguage.SelectedItem Is itmLanguageGreek
-                    Me.mfrmMain.Language = LanguageEnum.Greek
-                Case Me.cboLanguage.SelectedItem Is itmLanguageHebrew
-                    Me.mfrmMain.Language = LanguageEnum.Hebrew
-                Case Me.cboLanguage.SelectedItem Is itmLanguageHungarian
-                    Me.mfrmMain.Language = LanguageEnum.Hungarian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageItalian
-                    Me.mfrmMain.Language = LanguageEnum.Italian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageJapanese
-                    Me.mfrmMain.Language = LanguageEnum.Japanese
-                Case Me.cboLanguage.SelectedItem Is itmLanguageKorean
-                    Me.mfrmMain.Language = LanguageEnum.Korean
-                Case Me.cboLanguage.SelectedItem Is itmLanguageNorwegian
-                    Me.mfrmMain.Language = LanguageEnum.Norwegian
-                Case Me.cboLanguage.SelectedItem Is itmLanguagePolish
-                    Me.mfrmMain.Language = LanguageEnum.Polish
-                Case Me.cboLanguage.SelectedItem Is itmLanguagePortuguese
-                    Me.mfrmMain.Language = LanguageEnum.Portuguese
-                Case Me.cboLanguage.SelectedItem Is itmLanguageRomanian
-                    Me.mfrmMain.Language = LanguageEnum.Romanian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageRussian
-                    Me.mfrmMain.Language = LanguageEnum.Russian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageSerbian
-                    Me.mfrmMain.Language = LanguageEnum.Serbian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageSlovak
-                    Me.mfrmMain.Language = LanguageEnum.Slovak
-                Case Me.cboLanguage.SelectedItem Is itmLanguageSlovenian
-                    Me.mfrmMain.Language = LanguageEnum.Slovenian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageSpanish
-                    Me.mfrmMain.Language = LanguageEnum.Spanish
-                Case Me.cboLanguage.SelectedItem Is itmLanguageSwedish
-                    Me.mfrmMain.Language = LanguageEnum.Swedish
-                Case Me.cboLanguage.SelectedItem Is itmLanguageThai
-                    Me.mfrmMain.Language = LanguageEnum.Thai
-                Case Me.cboLanguage.SelectedItem Is itmLanguageTurkish
-                    Me.mfrmMain.Language = LanguageEnum.Turkish
-                Case Me.cboLanguage.SelectedItem Is itmLanguageUkrainian
-                    Me.mfrmMain.Language = LanguageEnum.Ukrainian
-                Case Me.cboLanguage.SelectedItem Is itmLanguageVietnamese
-                    Me.mfrmMain.Language = LanguageEnum.Vietnamese
+                Case Me.cboLanguages.SelectedItem Is itmLanguageEnglish
+                    Me.mvarCaller.Languages = LanguageEnum.English
+                Case Me.cboLanguages.SelectedItem Is itmLanguageArabic
+                    Me.mvarCaller.Languages = LanguageEnum.Arabic
+                Case Me.cboLanguages.SelectedItem Is itmLanguageBulgarian
+                    Me.mvarCaller.Languages = LanguageEnum.Bulgarian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageChinese
+                    Me.mvarCaller.Languages = LanguageEnum.Chinese
+                Case Me.cboLanguages.SelectedItem Is itmLanguageCroatian
+                    Me.mvarCaller.Languages = LanguageEnum.Croatian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageCzech
+                    Me.mvarCaller.Languages = LanguageEnum.Czech
+                Case Me.cboLanguages.SelectedItem Is itmLanguageDanish
+                    Me.mvarCaller.Languages = LanguageEnum.Danish
+                Case Me.cboLanguages.SelectedItem Is itmLanguageDutch
+                    Me.mvarCaller.Languages = LanguageEnum.Dutch
+                Case Me.cboLanguages.SelectedItem Is itmLanguageFinnish
+                    Me.mvarCaller.Languages = LanguageEnum.Finnish
+                Case Me.cboLanguages.SelectedItem Is itmLanguageFrench
+                    Me.mvarCaller.Languages = LanguageEnum.French
+                Case Me.cboLanguages.SelectedItem Is itmLanguageGerman
+                    Me.mvarCaller.Languages = LanguageEnum.German
+                Case Me.cboLanguages.SelectedItem Is itmLanguageGreek
+                    Me.mvarCaller.Languages = LanguageEnum.Greek
+                Case Me.cboLanguages.SelectedItem Is itmLanguageHebrew
+                    Me.mvarCaller.Languages = LanguageEnum.Hebrew
+                Case Me.cboLanguages.SelectedItem Is itmLanguageHungarian
+                    Me.mvarCaller.Languages = LanguageEnum.Hungarian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageItalian
+                    Me.mvarCaller.Languages = LanguageEnum.Italian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageJapanese
+                    Me.mvarCaller.Languages = LanguageEnum.Japanese
+                Case Me.cboLanguages.SelectedItem Is itmLanguageKorean
+                    Me.mvarCaller.Languages = LanguageEnum.Korean
+                Case Me.cboLanguages.SelectedItem Is itmLanguageNorwegian
+                    Me.mvarCaller.Languages = LanguageEnum.Norwegian
+                Case Me.cboLanguages.SelectedItem Is itmLanguagePolish
+                    Me.mvarCaller.Languages = LanguageEnum.Polish
+                Case Me.cboLanguages.SelectedItem Is itmLanguagePortuguese
+                    Me.mvarCaller.Languages = LanguageEnum.Portuguese
+                Case Me.cboLanguages.SelectedItem Is itmLanguageRomanian
+                    Me.mvarCaller.Languages = LanguageEnum.Romanian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageRussian
+                    Me.mvarCaller.Languages = LanguageEnum.Russian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageSerbian
+                    Me.mvarCaller.Languages = LanguageEnum.Serbian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageSlovak
+                    Me.mvarCaller.Languages = LanguageEnum.Slovak
+                Case Me.cboLanguages.SelectedItem Is itmLanguageSlovenian
+                    Me.mvarCaller.Languages = LanguageEnum.Slovenian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageSpanish
+                    Me.mvarCaller.Languages = LanguageEnum.Spanish
+                Case Me.cboLanguages.SelectedItem Is itmLanguageSwedish
+                    Me.mvarCaller.Languages = LanguageEnum.Swedish
+                Case Me.cboLanguages.SelectedItem Is itmLanguageThai
+                    Me.mvarCaller.Languages = LanguageEnum.Thai
+                Case Me.cboLanguages.SelectedItem Is itmLanguageTurkish
+                    Me.mvarCaller.Languages = LanguageEnum.Turkish
+                Case Me.cboLanguages.SelectedItem Is itmLanguageUkrainian
+                    Me.mvarCaller.Languages = LanguageEnum.Ukrainian
+                Case Me.cboLanguages.SelectedItem Is itmLanguageVietnamese
+                    Me.mvarCaller.Languages = LanguageEnum.Vietnamese
             End Select
         End If
 
