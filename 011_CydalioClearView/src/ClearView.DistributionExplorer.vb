@@ -21,40 +21,40 @@ Partial Public Class DistributionExplorer
 
         Try
 
-            LockForm(Me.Grid)
+            LockForm(Me.GridRange)
             Reset()
 
             'Clear formats from top grid
-            If Not Me.Grid.Styles("FixedRowHeaderStyle") Is Nothing Then
-                Me.Grid.Styles.Remove("FixedRowHeaderStyle")
+            If Not Me.GridRange.Styles("FixedRowHeaderStyle") Is Nothing Then
+                Me.GridRange.Styles.Remove("FixedRowHeaderStyle")
             End If
 
-            If Not Me.Grid.Styles("FixedColumnHeaderStyle") Is Nothing Then
-                Me.Grid.Styles.Remove("FixedColumnHeaderStyle")
+            If Not Me.GridRange.Styles("FixedColumnHeaderStyle") Is Nothing Then
+                Me.GridRange.Styles.Remove("FixedColumnHeaderStyle")
             End If
 
-            If Not Me.Grid.Styles("RangeColLow") Is Nothing Then
-                Me.Grid.Styles.Remove("RangeColLow")
+            If Not Me.GridRange.Styles("RangeColLow") Is Nothing Then
+                Me.GridRange.Styles.Remove("RangeColLow")
             End If
 
-            If Not Me.Grid.Styles("ColorCol") Is Nothing Then
-                Me.Grid.Styles.Remove("ColorCol")
+            If Not Me.GridRange.Styles("ColorCol") Is Nothing Then
+                Me.GridRange.Styles.Remove("ColorCol")
             End If
 
-            If Not Me.Grid.Styles("RangeColHigh") Is Nothing Then
-                Me.Grid.Styles.Remove("RangeColHigh")
+            If Not Me.GridRange.Styles("RangeColHigh") Is Nothing Then
+                Me.GridRange.Styles.Remove("RangeColHigh")
             End If
 
-            If Not Me.Grid.Styles("BooleanCol") Is Nothing Then
-                Me.Grid.Styles.Remove("BooleanCol")
+            If Not Me.GridRange.Styles("BooleanCol") Is Nothing Then
+                Me.GridRange.Styles.Remove("BooleanCol")
             End If
 
-            Me.Grid.Styles.Normal.Clear(StyleElementFlags.All)
+            Me.GridRange.Styles.Normal.Clear(StyleElementFlags.All)
 
-            Me.Grid.Styles.Normal.BackColor = GridStyle.GridBackColor(Me.ColorSchema)
+            Me.GridRange.Styles.Normal.BackColor = GridStyle.GridBackColor(Me.ColorSchema)
 
-            Dim oRowHeaderStyle As CellStyle = Me.Grid.Styles.Add("FixedRowHeaderStyle")
-            oRowHeaderStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oRowHeaderStyle As CellStyle = Me.GridRange.Styles.Add("FixedRowHeaderStyle")
+            oRowHeaderStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oRowHeaderStyle.BackColor = Color.FromArgb(234, 239, 247)
             oRowHeaderStyle.ForeColor = GridStyle.GridForeColor
             oRowHeaderStyle.TextAlign = TextAlignEnum.CenterCenter
@@ -65,8 +65,8 @@ Partial Public Class DistributionExplorer
             oRowHeaderStyle.Border.Style = BorderStyleEnum.Flat
             oRowHeaderStyle.Border.Width = 1
 
-            Dim oColumnHeaderStyle As CellStyle = Me.Grid.Styles.Add("FixedColumnHeaderStyle")
-            oColumnHeaderStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oColumnHeaderStyle As CellStyle = Me.GridRange.Styles.Add("FixedColumnHeaderStyle")
+            oColumnHeaderStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oColumnHeaderStyle.BackColor = Color.FromArgb(234, 239, 247)
             oColumnHeaderStyle.ForeColor = GridStyle.GridForeColor
             oColumnHeaderStyle.TextAlign = TextAlignEnum.CenterCenter
@@ -78,8 +78,8 @@ Partial Public Class DistributionExplorer
             oColumnHeaderStyle.Border.Width = 1
 
             'RangeColLow
-            Dim oRangeLowStyle As CellStyle = Me.Grid.Styles.Add("RangeColLow")
-            oRangeLowStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oRangeLowStyle As CellStyle = Me.GridRange.Styles.Add("RangeColLow")
+            oRangeLowStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oRangeLowStyle.BackColor = GridStyle.CellBackColor
             oRangeLowStyle.ForeColor = GridStyle.GridForeColor
             oRangeLowStyle.TextAlign = TextAlignEnum.RightCenter
@@ -90,8 +90,8 @@ Partial Public Class DistributionExplorer
             oRangeLowStyle.Format = "n"
 
             'ColorCol
-            Dim oColorStyle As CellStyle = Me.Grid.Styles.Add("ColorCol")
-            oColorStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oColorStyle As CellStyle = Me.GridRange.Styles.Add("ColorCol")
+            oColorStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oColorStyle.BackColor = DisplaySettings.BackColorPositive
             oColorStyle.ForeColor = GridStyle.GridForeColor
             oColorStyle.TextAlign = TextAlignEnum.CenterCenter
@@ -101,8 +101,8 @@ Partial Public Class DistributionExplorer
             oColorStyle.ImageAlign = ImageAlignEnum.CenterCenter
 
             'RangeColHigh
-            Dim oRangeHighStyle As CellStyle = Me.Grid.Styles.Add("RangeColHigh")
-            oRangeHighStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oRangeHighStyle As CellStyle = Me.GridRange.Styles.Add("RangeColHigh")
+            oRangeHighStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oRangeHighStyle.BackColor = GridStyle.CellBackColor
             oRangeHighStyle.ForeColor = GridStyle.GridForeColor
             oRangeHighStyle.TextAlign = TextAlignEnum.RightCenter
@@ -113,8 +113,8 @@ Partial Public Class DistributionExplorer
             oRangeHighStyle.Format = "n"
 
             'BooleanCol
-            Dim oBooleanStyle As CellStyle = Me.Grid.Styles.Add("BooleanCol")
-            oBooleanStyle.Font = New Font(Me.Grid.Font, FontStyle.Regular)
+            Dim oBooleanStyle As CellStyle = Me.GridRange.Styles.Add("BooleanCol")
+            oBooleanStyle.Font = New Font(Me.GridRange.Font, FontStyle.Regular)
             oBooleanStyle.BackColor = GridStyle.CellBackColor
             oBooleanStyle.ForeColor = GridStyle.GridForeColor
             oBooleanStyle.TextAlign = TextAlignEnum.RightCenter
@@ -123,7 +123,7 @@ Partial Public Class DistributionExplorer
             oBooleanStyle.Border.Style = BorderStyleEnum.Flat
             oBooleanStyle.Border.Width = 1
 
-            With Me.Grid
+            With Me.GridRange
                 .BeginUpdate()
                 ' Shrinks the grid to no rows and columns so nothing from an earlier call
                 ' survives the rebuild.
@@ -232,8 +232,8 @@ Partial Public Class DistributionExplorer
 
         Try
 
-            For oOffset = 1 To Me.Grid.Rows.Count - 1
-                Me.Grid.SetData(oOffset, 2, True)
+            For oOffset = 1 To Me.GridRange.Rows.Count - 1
+                Me.GridRange.SetData(oOffset, 2, True)
             Next
 
         Catch ex As Exception
@@ -254,8 +254,8 @@ Partial Public Class DistributionExplorer
 
         Try
 
-            For oOffset = 1 To Me.Grid.Rows.Count - 1
-                Me.Grid.SetData(oOffset, 2, False)
+            For oOffset = 1 To Me.GridRange.Rows.Count - 1
+                Me.GridRange.SetData(oOffset, 2, False)
             Next
 
         Catch ex As Exception
@@ -281,17 +281,17 @@ Partial Public Class DistributionExplorer
 
         Try
 
-            For oOffset = 1 To Me.Grid.Rows.Count - 1
+            For oOffset = 1 To Me.GridRange.Rows.Count - 1
 
                 ' Only rows whose UserData is exactly a DistributionRange are synced. The test
                 ' compares exact types, so rows with no UserData or another type are skipped.
-                oIsRange = Not Me.Grid.Rows(oOffset).UserData Is Nothing AndAlso Me.Grid.Rows(oOffset).UserData.GetType Is GetType(DistributionRange)
+                oIsRange = Not Me.GridRange.Rows(oOffset).UserData Is Nothing AndAlso Me.GridRange.Rows(oOffset).UserData.GetType Is GetType(DistributionRange)
 
                 If oIsRange Then
-                    oDistributionRange = CType(Me.Grid.Rows(oOffset).UserData, DistributionRange)
+                    oDistributionRange = CType(Me.GridRange.Rows(oOffset).UserData, DistributionRange)
                     ' An empty cell converts to False, so an unset row leaves its range
                     ' unchecked.
-                    oDistributionRange.GridToggleChecked = CBool(Me.Grid(oOffset, 2))
+                    oDistributionRange.GridToggleChecked = CBool(Me.GridRange(oOffset, 2))
                 End If
 
             Next

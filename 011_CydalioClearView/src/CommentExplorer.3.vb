@@ -3,14 +3,14 @@ Partial Public Class CommentExplorer
 
     Private Sub TSButtonMiddle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionAlignment = HorizontalAlignment.Center
+            Me.RTBComments.SelectionAlignment = HorizontalAlignment.Center
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub TSButtonRight_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionAlignment = HorizontalAlignment.Right
+            Me.RTBComments.SelectionAlignment = HorizontalAlignment.Right
         Catch ex As Exception
         End Try
     End Sub
@@ -18,14 +18,14 @@ Partial Public Class CommentExplorer
 
     Private Sub TSButtonBold_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim bvstat As Boolean = (Me.RichTextBox1.SelectionFont Is Nothing)
+            Dim bvstat As Boolean = (Me.RTBComments.SelectionFont Is Nothing)
 
             If bvstat = True Then Exit Sub
 
             ' SelectionFont is Nothing when the selection spans more than one font, so the toggle
             ' does nothing for a mixed selection.
-            If Me.RichTextBox1.SelectionFont.Bold = True Then : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Regular)
-            Else : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Bold)
+            If Me.RTBComments.SelectionFont.Bold = True Then : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Regular)
+            Else : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Bold)
             End If
 
         Catch vrfex As Exception
@@ -34,14 +34,14 @@ Partial Public Class CommentExplorer
 
     Private Sub TSButtonItalic_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim bvstat As Boolean = (Me.RichTextBox1.SelectionFont Is Nothing)
+            Dim bvstat As Boolean = (Me.RTBComments.SelectionFont Is Nothing)
 
             If bvstat = True Then Exit Sub
 
             ' As with bold, only family and size carry over, so any other style on the selection
             ' is replaced.
-            If Me.RichTextBox1.SelectionFont.Italic = True Then : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Regular)
-            Else : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Italic)
+            If Me.RTBComments.SelectionFont.Italic = True Then : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Regular)
+            Else : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Italic)
             End If
 
         Catch vrfex As Exception
@@ -50,14 +50,14 @@ Partial Public Class CommentExplorer
 
     Private Sub TSButtonUnderline_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim bvstat As Boolean = (Me.RichTextBox1.SelectionFont Is Nothing)
+            Dim bvstat As Boolean = (Me.RTBComments.SelectionFont Is Nothing)
 
             If bvstat = True Then Exit Sub
 
             ' As with bold, only family and size carry over, so any other style on the selection
             ' is replaced.
-            If Me.RichTextBox1.SelectionFont.Underline = True Then : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Regular)
-            Else : Me.RichTextBox1.SelectionFont = New Font(Me.RichTextBox1.SelectionFont.FontFamily, Me.RichTextBox1.SelectionFont.Size, FontStyle.Underline)
+            If Me.RTBComments.SelectionFont.Underline = True Then : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Regular)
+            Else : Me.RTBComments.SelectionFont = New Font(Me.RTBComments.SelectionFont.FontFamily, Me.RTBComments.SelectionFont.Size, FontStyle.Underline)
             End If
 
         Catch vrfex As Exception
@@ -89,9 +89,9 @@ Partial Public Class CommentExplorer
             fmt = DataFormats.GetFormat(DataFormats.Bitmap)
 
             ' If the box refuses the bitmap format, nothing is inserted and no message is shown.
-            If Me.RichTextBox1.CanPaste(fmt) = True Then
+            If Me.RTBComments.CanPaste(fmt) = True Then
 
-                Me.RichTextBox1.Paste(fmt)
+                Me.RTBComments.Paste(fmt)
 
             End If
 
@@ -107,42 +107,42 @@ Partial Public Class CommentExplorer
         Try
             ' SelectionIndent is in pixels, so these menu items set fixed pixel offsets from the
             ' left edge.
-            Me.RichTextBox1.SelectionIndent = 0
+            Me.RTBComments.SelectionIndent = 0
         Catch ex As Exception
         End Try
     End Sub 'MenuIndentNone_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuIndent5_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionIndent = 5
+            Me.RTBComments.SelectionIndent = 5
         Catch ex As Exception
         End Try
     End Sub 'MenuIndent5_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuIndent10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionIndent = 10
+            Me.RTBComments.SelectionIndent = 10
         Catch ex As Exception
         End Try
     End Sub 'MenuIndent10_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuIndent15_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionIndent = 15
+            Me.RTBComments.SelectionIndent = 15
         Catch ex As Exception
         End Try
     End Sub 'MenuIndent15_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuIndent20_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionIndent = 20
+            Me.RTBComments.SelectionIndent = 20
         Catch ex As Exception
         End Try
     End Sub 'MenuIndent20_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuIndent25_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionIndent = 25
+            Me.RTBComments.SelectionIndent = 25
         Catch ex As Exception
         End Try
     End Sub 'MenuIndent25_Click(sender As Object, e As System.EventArgs)
@@ -151,15 +151,15 @@ Partial Public Class CommentExplorer
         Try
             ' The hanging indent is set before the bullet is switched on, so bulleted lines get
             ' the 10-pixel offset.
-            Me.RichTextBox1.SelectionHangingIndent = 10
-            Me.RichTextBox1.SelectionBullet = True
+            Me.RTBComments.SelectionHangingIndent = 10
+            Me.RTBComments.SelectionBullet = True
         Catch ex As Exception
         End Try
     End Sub 'MenuBulletsAdd_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuBulletsRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectionBullet = False
+            Me.RTBComments.SelectionBullet = False
         Catch ex As Exception
         End Try
     End Sub 'MenuBulletsRemove_Click(sender As Object, e As System.EventArgs)
@@ -179,12 +179,12 @@ Partial Public Class CommentExplorer
             Me.mnuCut.Enabled = False
             Me.mnuPaste.Enabled = False
 
-            Me.mnuUndo.Enabled = Me.RichTextBox1.CanUndo
+            Me.mnuUndo.Enabled = Me.RTBComments.CanUndo
 
-            Me.mnuRedo.Enabled = Me.RichTextBox1.CanRedo
+            Me.mnuRedo.Enabled = Me.RTBComments.CanRedo
 
             ' Cut and copy are enabled only when at least one character is selected.
-            If Me.RichTextBox1.SelectedText.Length > 0 Then
+            If Me.RTBComments.SelectedText.Length > 0 Then
                 Me.mnuCopy.Enabled = True
                 Me.mnuCut.Enabled = True
             End If
@@ -207,7 +207,7 @@ Partial Public Class CommentExplorer
 
             ' e.X and e.Y are relative to the control that raised the event, and converting them
             ' through RichTextBox1 places the menu under the cursor.
-            Me.PopupMenu.Show(Me.RichTextBox1.PointToScreen(p))
+            Me.PopupMenu.Show(Me.RTBComments.PointToScreen(p))
         Catch ex As Exception
         End Try
     End Sub 'OnRTBCommentsMouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs)
@@ -216,11 +216,11 @@ Partial Public Class CommentExplorer
         Try
             ' The dialog opens on the current background colour, and the selection keeps its
             ' colour unless OK is chosen.
-            Me.ColorDialog1.Color = Me.RichTextBox1.SelectionBackColor
+            Me.ColorDialog1.Color = Me.RTBComments.SelectionBackColor
 
             If Me.ColorDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
-                Me.RichTextBox1.SelectionBackColor = Me.ColorDialog1.Color
+                Me.RTBComments.SelectionBackColor = Me.ColorDialog1.Color
 
             End If
         Catch ex As Exception
@@ -229,42 +229,42 @@ Partial Public Class CommentExplorer
 
     Private Sub MenuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.Copy()
+            Me.RTBComments.Copy()
         Catch ex As Exception
         End Try
     End Sub 'MenuCopy_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuCut_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.Cut()
+            Me.RTBComments.Cut()
         Catch ex As Exception
         End Try
     End Sub 'MenuCut_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.Paste()
+            Me.RTBComments.Paste()
         Catch ex As Exception
         End Try
     End Sub 'MenuPaste_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuRedo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' These handlers have no Try block, so the CanRedo check is the only guard before Redo.
-        Dim stat As Boolean = Me.RichTextBox1.CanRedo
+        Dim stat As Boolean = Me.RTBComments.CanRedo
         If stat = False Then Exit Sub
-        Me.RichTextBox1.Redo()
+        Me.RTBComments.Redo()
     End Sub 'MenuRedo_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' These handlers have no Try block, so the CanUndo check is the only guard before Undo.
-        Dim stat As Boolean = Me.RichTextBox1.CanUndo
+        Dim stat As Boolean = Me.RTBComments.CanUndo
         If stat = False Then Exit Sub
-        Me.RichTextBox1.Undo()
+        Me.RTBComments.Undo()
     End Sub 'MenuUndo_Click(sender As Object, e As System.EventArgs)
 
     Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Me.RichTextBox1.SelectAll()
+            Me.RTBComments.SelectAll()
         Catch ex As Exception
         End Try
     End Sub 'MenuSelectAll_Click(sender As Object, e As System.EventArgs)

@@ -20,17 +20,17 @@ Partial Public Class DistributionExplorer
 
       ' Clears styles left from an earlier fill. The Else branch below adds them again under the
       ' same names.
-      If Me.RangeAnalysisFlexGrid.Styles("FixedRowHeaderStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("FixedRowHeaderStyle")
-      If Me.RangeAnalysisFlexGrid.Styles("FixedColumnHeaderStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("FixedColumnHeaderStyle")
-      If Me.RangeAnalysisFlexGrid.Styles("DataStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("DataStyle")
-      If Me.RangeAnalysisFlexGrid.Styles("SSubtotal0") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("SSubtotal0")
-      If Me.RangeAnalysisFlexGrid.Styles("SSubtotal1") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("SSubtotal1")
-      If Me.RangeAnalysisFlexGrid.Styles("NumStyle") IsNot Nothing Then Me.RangeAnalysisFlexGrid.Styles.Remove("NumStyle")
+      If Me.GridRangeAnalysis.Styles("FixedRowHeaderStyle") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("FixedRowHeaderStyle")
+      If Me.GridRangeAnalysis.Styles("FixedColumnHeaderStyle") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("FixedColumnHeaderStyle")
+      If Me.GridRangeAnalysis.Styles("DataStyle") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("DataStyle")
+      If Me.GridRangeAnalysis.Styles("SSubtotal0") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("SSubtotal0")
+      If Me.GridRangeAnalysis.Styles("SSubtotal1") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("SSubtotal1")
+      If Me.GridRangeAnalysis.Styles("NumStyle") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("NumStyle")
 
       Me.InitializeStyles()
 
       Me.PrepareGridStyles(Me)
-      Me.SetStyles(Me.RangeAnalysisFlexGrid)
+      Me.SetStyles(Me.GridRangeAnalysis)
 
       Dim __DistributionAnalysis As IDistributionAnalysis
 
@@ -51,7 +51,7 @@ Partial Public Class DistributionExplorer
       Dim __DistributionCell As DistributionCell
 
       Dim __FlexGrid As C1.Win.C1FlexGrid.C1FlexGrid
-      __FlexGrid = Me.RangeAnalysisFlexGrid
+      __FlexGrid = Me.GridRangeAnalysis
       Me.PrepareGrid(__FlexGrid)
 
       Dim __PivotTable As PivotTable
@@ -60,12 +60,12 @@ Partial Public Class DistributionExplorer
       ' must exist after PrepareData.
       If Not __PivotTable Is Nothing Then
         Me.PrepareData(__PivotTable)
-        __HeaderStyle = Me.RangeAnalysisFlexGrid.Styles("FixedColumnHeaderStyle")
-        __DataStyle = Me.RangeAnalysisFlexGrid.Styles("DataStyle")
-        __SubtotalStyle = Me.RangeAnalysisFlexGrid.Styles("SSubtotal0")
-        __NumStyle = Me.RangeAnalysisFlexGrid.Styles("NumStyle")
+        __HeaderStyle = Me.GridRangeAnalysis.Styles("FixedColumnHeaderStyle")
+        __DataStyle = Me.GridRangeAnalysis.Styles("DataStyle")
+        __SubtotalStyle = Me.GridRangeAnalysis.Styles("SSubtotal0")
+        __NumStyle = Me.GridRangeAnalysis.Styles("NumStyle")
       Else
-        __HeaderStyle = Me.RangeAnalysisFlexGrid.Styles.Add("FixedColumnHeaderStyle")
+        __HeaderStyle = Me.GridRangeAnalysis.Styles.Add("FixedColumnHeaderStyle")
         __HeaderStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
         __HeaderStyle.BackColor = Color.FromArgb(234, 239, 247)
         __HeaderStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
@@ -76,7 +76,7 @@ Partial Public Class DistributionExplorer
         __HeaderStyle.Border.Style = BorderStyleEnum.Flat
         __HeaderStyle.Border.Width = 1
 
-        __DataStyle = Me.RangeAnalysisFlexGrid.Styles.Add("DataStyle")
+        __DataStyle = Me.GridRangeAnalysis.Styles.Add("DataStyle")
         __DataStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
         __DataStyle.BackColor = Common.Utility.GetWorksheetColor()
         __DataStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
@@ -86,7 +86,7 @@ Partial Public Class DistributionExplorer
         __DataStyle.Border.Style = BorderStyleEnum.Flat
         __DataStyle.Border.Width = 1
 
-        __SubtotalStyle = Me.RangeAnalysisFlexGrid.Styles.Add("SSubtotal0")
+        __SubtotalStyle = Me.GridRangeAnalysis.Styles.Add("SSubtotal0")
         __SubtotalStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
         __SubtotalStyle.BackColor = Color.FromArgb(201, 223, 243)
         __SubtotalStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
@@ -97,7 +97,7 @@ Partial Public Class DistributionExplorer
         __SubtotalStyle.Border.Style = BorderStyleEnum.Flat
         __SubtotalStyle.Border.Width = 1
 
-        __NumStyle = Me.RangeAnalysisFlexGrid.Styles.Add("NumStyle")
+        __NumStyle = Me.GridRangeAnalysis.Styles.Add("NumStyle")
         __NumStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
         __NumStyle.BackColor = Color.FromArgb(201, 223, 243)
         __NumStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
@@ -111,18 +111,18 @@ Partial Public Class DistributionExplorer
 
       ' One fixed header row and one fixed column. Column 0 stays empty and holds the tree and
       ' the total captions.
-      Me.RangeAnalysisFlexGrid.Cols.Count = 6
-      Me.RangeAnalysisFlexGrid.Rows.Count = 1
-      Me.RangeAnalysisFlexGrid.Cols.Fixed = 1
-      Me.RangeAnalysisFlexGrid.Rows.Fixed = 1
+      Me.GridRangeAnalysis.Cols.Count = 6
+      Me.GridRangeAnalysis.Rows.Count = 1
+      Me.GridRangeAnalysis.Cols.Fixed = 1
+      Me.GridRangeAnalysis.Rows.Fixed = 1
       ' Column 3 holds the raw cell values, which show in the "n" format.
-      Me.RangeAnalysisFlexGrid.Cols(3).Format = "n"
+      Me.GridRangeAnalysis.Cols(3).Format = "n"
 
-      Me.AdjustRowHeights(Me.RangeAnalysisFlexGrid)
+      Me.AdjustRowHeights(Me.GridRangeAnalysis)
 
       __FlexGrid = Nothing
 
-      __FlexGrid = Me.RangeAnalysisFlexGrid
+      __FlexGrid = Me.GridRangeAnalysis
       Me.PrepareGrid(__FlexGrid)
 
       __FlexGrid.SetData(0, 1, "Range")
@@ -177,7 +177,7 @@ Partial Public Class DistributionExplorer
 
       __FlexGrid = Nothing
 
-      __FlexGrid = Me.RangeAnalysisFlexGrid
+      __FlexGrid = Me.GridRangeAnalysis
       Me.PrepareGrid(__FlexGrid)
 
       __FlexGrid.Tree.Column = 0
