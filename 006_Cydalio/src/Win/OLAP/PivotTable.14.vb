@@ -180,7 +180,7 @@ Namespace Win.OLAP
             ' Clicks are passed on only in pivot or snapshot mode, and only when there is a query
             ' or snapshot to act on. Other modes and other buttons, such as middle, are ignored.
             If Me.QueryUsageMode = Solutions.QueryUsageMode.PivotTable Then
-                If Me.CurrentQuery Is Nothing Then Exit Sub
+                If Me.ParserBuilder Is Nothing Then Exit Sub
 
                 MyAction = EventArgs.Button 'remember which button was press before the mouse button come up
                 If MyAction = Windows.Forms.MouseButtons.Right Then

@@ -126,9 +126,9 @@ Namespace Win.OLAP
                 ' and "A||B" gives three, because Split keeps the empty middle entry.
                 If MyProperty?.Value IsNot Nothing Then
                     MyPString = CStr(MyProperty.Value)
-                    ' Text rejected by ChekNothing, or a missing property, returns an empty
+                    ' Empty text, or a missing property, returns an empty
                     ' CVStrings rather than Nothing.
-                    If Not ChekNothing(MyPString) Then
+                    If Not String.IsNullOrEmpty(MyPString) Then
                         MyPArray = MyPString.Split("|"c)
                     End If
                 End If
@@ -183,10 +183,10 @@ Namespace Win.OLAP
                 ' is re-run.
                 Me.PivotProperties.SetProperty("ShowEmptyValuesInRows", GetType(Boolean), value)
 
-                ' The query text comes from converting the builder to a string. Nothing runs when
-                ' ChekNothing rejects that text.
+                ' The query text comes from converting the builder to a string. Nothing runs when the
+                ' text is empty.
                 Dim MyMdxCommand As String = CStr(Me.ParserBuilder)
-                Dim MyFound As Boolean = Not ChekNothing(MyMdxCommand)
+                Dim MyFound As Boolean = Not String.IsNullOrEmpty(MyMdxCommand)
                 ' Re-runs only when axis 0's NonEmptyFunction is absent for True or present for
                 ' False. Otherwise the stored value waits for the next query.
                 If MyFound Then

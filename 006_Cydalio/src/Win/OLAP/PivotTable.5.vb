@@ -115,17 +115,17 @@ Partial Public MustInherit Class PivotTable
             Dim bolExecuteQuery As Boolean
 
             ' Without a current query nothing is changed or saved.
-            bolExecuteQuery = Not Me.CurrentQuery Is Nothing
+            bolExecuteQuery = Not Me.ParserBuilder Is Nothing
 
             If Not bolExecuteQuery Then Exit Property
 
-            Me.CurrentQuery.UseServerFormatting = Not Me.CurrentQuery.UseServerFormatting
+            Me.ParserBuilder.UseServerFormatting = Not Me.ParserBuilder.UseServerFormatting
 
             ' The setting is saved before the command is checked, so it persists even when no
             ' query runs.
             Me.PivotProperties.SetProperty("UseServerFormatting", GetType(Boolean), value)
 
-            mvarReturnValue = mvarParserBuilder.FullCommand
+            mvarReturnValue = mvarParserBuilder.DefaultMdx
 
             bolExecuteQuery = Not String.IsNullOrEmpty(mvarReturnValue)
 
