@@ -46,9 +46,8 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        ' CType returns Nothing only when ActiveWindow is Nothing. An active window of any
-        ' other type raises InvalidCastException instead.
-        GridBar = CType(ActiveWindow, PivotGraph)
+        ' The active pivot graph; Nothing when no graph is active.
+        GridBar = Me.PivotGraph
         If GridBar Is Nothing Then Exit Sub
         If Not GridBar.HasAxisX Then Exit Sub
 
@@ -64,15 +63,15 @@ Partial Public Class PowerPanels
             Case MySender Is Me.cbMnuXAxisReversed
                 ' Choosing a direction also shows the axis, so the same command brings back an
                 ' axis that was hidden.
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = True
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Reversed = True
+                Me.PivotGraph.ChartArea.AxisX.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.Reversed = True
             Case MySender Is Me.cbMnuXAxisNormal
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = True
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Reversed = False
+                Me.PivotGraph.ChartArea.AxisX.Visible = True
+                Me.PivotGraph.ChartArea.AxisX.Reversed = False
             Case MySender Is Me.cbMnuXAxisHidden
                 ' Hiding leaves Reversed as it is. Both direction commands set it explicitly
                 ' when the axis is shown again.
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Visible = False
+                Me.PivotGraph.ChartArea.AxisX.Visible = False
         End Select
 
         ' The checks come from the chart's state, not from the sender, so exactly one of the
@@ -87,7 +86,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        GridBar = CType(ActiveWindow, PivotGraph)
+        GridBar = Me.PivotGraph
         If GridBar Is Nothing Then Exit Sub
         If Not GridBar.HasAxisX Then Exit Sub
 
@@ -95,23 +94,23 @@ Partial Public Class PowerPanels
             Case MySender Is Me.miXAxisLabelsNone
                 ' Hiding the labels also removes the tick marks. Compass is left unchanged, so
                 ' the axis keeps its last side.
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
+                Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
                 Me.miXAxisLabelsNone.Checked = True
             Case MySender Is Me.miXAxisLabelsTop
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
                 ' North places the labels and major ticks above the plot area, and South
                 ' places them below. Minor ticks are always off.
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.North
+                Me.PivotGraph.ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.North
                 Me.miXAxisLabelsTop.Checked = True
             Case MySender Is Me.miXAxisLabelsBottom
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.South
+                Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.South
                 Me.miXAxisLabelsBottom.Checked = True
         End Select
     End Sub
@@ -122,7 +121,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        GridBar = CType(ActiveWindow, PivotGraph)
+        GridBar = Me.PivotGraph
         If GridBar Is Nothing Then Exit Sub
         If Not GridBar.HasAxisX Then Exit Sub
 
@@ -132,19 +131,19 @@ Partial Public Class PowerPanels
         Select Case True
             Case MySender Is Me.miXAxisTitleNone
                 ' An empty Text is what counts as "no title" in the checks below.
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text = String.Empty
+                Me.PivotGraph.ChartArea.AxisX.Text = String.Empty
             Case MySender Is Me.miShowXAxisTitle
                 ' The title comes from the PivotGraphData held in the window's Tag. When the
                 ' Tag is Nothing, the current text is kept.
                 PGraph = CType(ActiveWindow.Tag, Cydalio.Olap.Data.PivotGraphData)
                 If Not PGraph Is Nothing Then
-                    CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text = PGraph.AxisXTitle
+                    Me.PivotGraph.ChartArea.AxisX.Text = PGraph.AxisXTitle
                 End If
         End Select
 
         ' If the stored AxisXTitle is empty, choosing Show still leaves "None" checked.
-        Me.miXAxisTitleNone.Checked = String.Equals(CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text, String.Empty)
-        Me.miShowXAxisTitle.Checked = Not String.Equals(CType(ActiveWindow, PivotGraph).ChartArea.AxisX.Text, String.Empty)
+        Me.miXAxisTitleNone.Checked = String.Equals(Me.PivotGraph.ChartArea.AxisX.Text, String.Empty)
+        Me.miShowXAxisTitle.Checked = Not String.Equals(Me.PivotGraph.ChartArea.AxisX.Text, String.Empty)
     End Sub
 
 #End Region
@@ -155,7 +154,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        GridBar = CType(ActiveWindow, PivotGraph)
+        GridBar = Me.PivotGraph
         If GridBar Is Nothing Then Exit Sub
         If Not GridBar.HasAxisY Then Exit Sub
 
@@ -165,20 +164,20 @@ Partial Public Class PowerPanels
 
         Select Case True
             Case MySender Is Me.cbMnuYAxisReversed
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = True
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed = True
+                Me.PivotGraph.ChartArea.AxisY.Visible = True
+                Me.PivotGraph.ChartArea.AxisY.Reversed = True
             Case MySender Is Me.cbMnuYAxisNormal
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = True
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed = False
+                Me.PivotGraph.ChartArea.AxisY.Visible = True
+                Me.PivotGraph.ChartArea.AxisY.Reversed = False
             Case MySender Is Me.cbMnuYAxisHidden
-                CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible = False
+                Me.PivotGraph.ChartArea.AxisY.Visible = False
         End Select
 
         ' The checks are derived from the chart the same way as for the X axis, so exactly one
         ' item stays checked.
-        Me.cbMnuYAxisReversed.Checked = CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible AndAlso CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed
-        Me.cbMnuYAxisNormal.Checked = CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible AndAlso Not CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Reversed
-        Me.cbMnuYAxisHidden.Checked = Not CType(ActiveWindow, PivotGraph).ChartArea.AxisY.Visible
+        Me.cbMnuYAxisReversed.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Me.PivotGraph.ChartArea.AxisY.Reversed
+        Me.cbMnuYAxisNormal.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Not Me.PivotGraph.ChartArea.AxisY.Reversed
+        Me.cbMnuYAxisHidden.Checked = Not Me.PivotGraph.ChartArea.AxisY.Visible
     End Sub
 #End Region
 

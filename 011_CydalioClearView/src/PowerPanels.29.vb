@@ -27,7 +27,7 @@ Partial Public Class PowerPanels
    Exit Sub
   End If
 
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(_PivotGraph, Cydalio.Win.OLAP.PivotGraph)
+  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
   ' With no chart, or a hidden one, the axis and the button states stay untouched.
   If GraphArea Is Nothing Then
    Exit Sub
@@ -42,21 +42,21 @@ Partial Public Class PowerPanels
    ' Hiding the labels turns off both tick kinds but leaves Compass as it was. A later West or
    ' East choice sets the side again.
    Case MySender Is RTBAxisYLabelsNone
-    _PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.None
-    _PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.None
-    _PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.None
+    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.None
+    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.None
+    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.None
     RTBAxisYLabelsNone.Pressed = True
    Case MySender Is RTBAxisYLabelsWest
-    _PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
-    _PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
-    _PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
-    _PivotGraph.ChartArea.AxisY.Compass = CompassEnum.West
+    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
+    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
+    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
+    Me.PivotGraph.ChartArea.AxisY.Compass = CompassEnum.West
     RTBAxisYLabelsWest.Pressed = True
    Case MySender Is RTBAxisYLabelsEast
-    _PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
-    _PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
-    _PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
-    _PivotGraph.ChartArea.AxisY.Compass = CompassEnum.East
+    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
+    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
+    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
+    Me.PivotGraph.ChartArea.AxisY.Compass = CompassEnum.East
     RTBAxisYLabelsEast.Pressed = True
   End Select
 
@@ -68,7 +68,7 @@ Partial Public Class PowerPanels
    Exit Sub
   End If
 
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(_PivotGraph, Cydalio.Win.OLAP.PivotGraph)
+  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
   If GraphArea Is Nothing Then
    Exit Sub
   End If
@@ -115,7 +115,7 @@ Partial Public Class PowerPanels
    Exit Sub
   End If
 
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(_PivotGraph, Cydalio.Win.OLAP.PivotGraph)
+  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
   If GraphArea Is Nothing Then
    Exit Sub
   End If
@@ -133,33 +133,33 @@ Partial Public Class PowerPanels
    ' An empty text hides the title. Alignment and overlap stay as they were for when a title
    ' returns.
    Case MySender Is RTBAxisYTitleNone
-    _PivotGraph.ChartArea.AxisY.Text = String.Empty
+    Me.PivotGraph.ChartArea.AxisY.Text = String.Empty
     RTBAxisYTitleNone.Pressed = True
    Case MySender Is RTBAxisYTitleFar
-    Dim MyGraphData As PivotGraphData = CType(_PivotGraph.Graph, PivotGraphData)
+    Dim MyGraphData As PivotGraphData = CType(Me.PivotGraph.Graph, PivotGraphData)
     ' Without graph data the current title text stays, and only alignment and overlap change.
     If MyGraphData IsNot Nothing Then
-     _PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
+     Me.PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
     End If
-    _PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Far
+    Me.PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Far
     ' Reset so that an earlier center-no-overlap choice does not carry over.
-    _PivotGraph.ChartArea.AxisY.NoAnnoOverlap = False
+    Me.PivotGraph.ChartArea.AxisY.NoAnnoOverlap = False
     RTBAxisYTitleFar.Pressed = True
    Case MySender Is RTBAxisYTitleCenter
-    Dim MyGraphData As PivotGraphData = CType(_PivotGraph.Graph, PivotGraphData)
+    Dim MyGraphData As PivotGraphData = CType(Me.PivotGraph.Graph, PivotGraphData)
     If MyGraphData IsNot Nothing Then
-     _PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
+     Me.PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
     End If
-    _PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Center
-    _PivotGraph.ChartArea.AxisY.NoAnnoOverlap = False
+    Me.PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Center
+    Me.PivotGraph.ChartArea.AxisY.NoAnnoOverlap = False
     RTBAxisYTitleCenter.Pressed = True
    Case MySender Is RTBAxisYTitleCenterNoOverlap
-    Dim MyGraphData As PivotGraphData = CType(_PivotGraph.Graph, PivotGraphData)
+    Dim MyGraphData As PivotGraphData = CType(Me.PivotGraph.Graph, PivotGraphData)
     If MyGraphData IsNot Nothing Then
-     _PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
+     Me.PivotGraph.ChartArea.AxisY.Text = MyGraphData.AxisYText
     End If
-    _PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Center
-    _PivotGraph.ChartArea.AxisY.NoAnnoOverlap = True
+    Me.PivotGraph.ChartArea.AxisY.Alignment = System.Drawing.StringAlignment.Center
+    Me.PivotGraph.ChartArea.AxisY.NoAnnoOverlap = True
     RTBAxisYTitleCenterNoOverlap.Pressed = True
   End Select
  End Sub

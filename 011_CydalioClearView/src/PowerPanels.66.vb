@@ -6,7 +6,7 @@ Partial Public Class PowerPanels
 #Region " Page Layout "
 
   ''' <summary>
-  ''' Builds the page-layout ribbon items once per form and then loads them from mobjPageSettings.
+  ''' Builds the page-layout ribbon items once per form and then loads them from CVPageSettings.
   ''' The margin, header and footer groups are built only while they are still empty. The
   ''' font-size lists and paper-size buttons are filled on every pass that gets past the guard.
   ''' </summary>
@@ -267,12 +267,12 @@ Partial Public Class PowerPanels
     Try
       ' The list is refreshed before it is counted. If it is empty, no paper-size group is added
       ' at all.
-      mobjPageSettings.PopulatePaperSizeList()
-      If mobjPageSettings.PaperSizes.Count > 0 Then
+      Me.CVPageSettings.PopulatePaperSizeList()
+      If Me.CVPageSettings.PaperSizes.Count > 0 Then
         ' All paper-size buttons go into one toggle group, so the choice behaves as a single
         ' selection.
         Dim btnGroup As New C1.Win.C1Ribbon.RibbonToggleGroup
-        For Each objPaperSize In mobjPageSettings.PaperSizes
+        For Each objPaperSize In Me.CVPageSettings.PaperSizes
           btnPaperSize = New C1.Win.C1Ribbon.RibbonToggleButton
           btnPaperSize.Text = objPaperSize.Description
           ' The CVPaperSize object itself is kept on the button rather than just its
@@ -283,7 +283,7 @@ Partial Public Class PowerPanels
           AddHandler btnPaperSize.PressedChanged, AddressOf OnPaperSizeChanged
           ' String.Equals is case-sensitive here and treats two Nothing names as equal. A size
           ' is marked only when its PaperName matches the current one exactly.
-          If String.Equals(mobjPageSettings.PaperSize.PaperName, objPaperSize.PaperSize.PaperName) Then
+          If String.Equals(Me.CVPageSettings.PaperSize.PaperName, objPaperSize.PaperSize.PaperName) Then
             btnPaperSize.Pressed = True
           End If
           btnGroup.Items.Add(btnPaperSize)
@@ -292,39 +292,39 @@ Partial Public Class PowerPanels
       End If
 
       'set the margins according to paper size
-      rnbMarginsLeft.Value = ConvertMargin(mobjPageSettings.Margins.Left)
-      rnbMarginsRight.Value = ConvertMargin(mobjPageSettings.Margins.Right)
-      rnbMarginsTop.Value = ConvertMargin(mobjPageSettings.Margins.Top)
-      rnbMarginsBottom.Value = ConvertMargin(mobjPageSettings.Margins.Bottom)
+      rnbMarginsLeft.Value = ConvertMargin(Me.CVPageSettings.Margins.Left)
+      rnbMarginsRight.Value = ConvertMargin(Me.CVPageSettings.Margins.Right)
+      rnbMarginsTop.Value = ConvertMargin(Me.CVPageSettings.Margins.Top)
+      rnbMarginsBottom.Value = ConvertMargin(Me.CVPageSettings.Margins.Bottom)
 
       ' The two orientation buttons are always set to opposite states from the one Landscape
       ' value.
-      RBPortrait.Pressed = Not mobjPageSettings.Landscape
-      RBLandscape.Pressed = mobjPageSettings.Landscape
+      RBPortrait.Pressed = Not Me.CVPageSettings.Landscape
+      RBLandscape.Pressed = Me.CVPageSettings.Landscape
 
-      rtbPrintHeader.Text = mobjPageSettings.HeaderText
-      rtbPrintFooter.Text = mobjPageSettings.FooterText
-      rcpHeaderColor.Color = mobjPageSettings.HeaderColor
-      rcpFooterColor.Color = mobjPageSettings.FooterColor
+      rtbPrintHeader.Text = Me.CVPageSettings.HeaderText
+      rtbPrintFooter.Text = Me.CVPageSettings.FooterText
+      rcpHeaderColor.Color = Me.CVPageSettings.HeaderColor
+      rcpFooterColor.Color = Me.CVPageSettings.FooterColor
 
       ' When no header font is stored, the font box is left as it is, the size keeps the "8" set
       ' above, and the style buttons keep their current state.
-      If mobjPageSettings.HeaderFont IsNot Nothing Then
-        rfcHeaderFont.Text = mobjPageSettings.HeaderFont.Name
+      If Me.CVPageSettings.HeaderFont IsNot Nothing Then
+        rfcHeaderFont.Text = Me.CVPageSettings.HeaderFont.Name
         ' CInt rounds half to even, so a font size of 10.5 shows as 10 and 11.5 shows as 12. The
         ' resulting text need not match an entry in the list.
-        rfcHeaderFontSize.Text = CStr(CInt(mobjPageSettings.HeaderFont.Size))
-        rtbPrintHeaderBold.Pressed = mobjPageSettings.HeaderFont.Bold
-        rtbPrintHeaderItalic.Pressed = mobjPageSettings.HeaderFont.Italic
-        rtbPrintHeaderUnderline.Pressed = mobjPageSettings.HeaderFont.Underline
+        rfcHeaderFontSize.Text = CStr(CInt(Me.CVPageSettings.HeaderFont.Size))
+        rtbPrintHeaderBold.Pressed = Me.CVPageSettings.HeaderFont.Bold
+        rtbPrintHeaderItalic.Pressed = Me.CVPageSettings.HeaderFont.Italic
+        rtbPrintHeaderUnderline.Pressed = Me.CVPageSettings.HeaderFont.Underline
       End If
 
-      If mobjPageSettings.FooterFont IsNot Nothing Then
-        rfcFooterFont.Text = mobjPageSettings.FooterFont.Name
-        rfcFooterFontSize.Text = CStr(CInt(mobjPageSettings.FooterFont.Size))
-        rtbPrintFooterBold.Pressed = mobjPageSettings.FooterFont.Bold
-        rtbPrintFooterItalic.Pressed = mobjPageSettings.FooterFont.Italic
-        rtbPrintFooterUnderline.Pressed = mobjPageSettings.FooterFont.Underline
+      If Me.CVPageSettings.FooterFont IsNot Nothing Then
+        rfcFooterFont.Text = Me.CVPageSettings.FooterFont.Name
+        rfcFooterFontSize.Text = CStr(CInt(Me.CVPageSettings.FooterFont.Size))
+        rtbPrintFooterBold.Pressed = Me.CVPageSettings.FooterFont.Bold
+        rtbPrintFooterItalic.Pressed = Me.CVPageSettings.FooterFont.Italic
+        rtbPrintFooterUnderline.Pressed = Me.CVPageSettings.FooterFont.Underline
       End If
     Catch ex As Exception
     End Try
