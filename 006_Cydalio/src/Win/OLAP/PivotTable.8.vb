@@ -191,7 +191,7 @@ Partial Public MustInherit Class PivotTable
         For Each wDimension In OlapConnection.Cube.Dimensions
             wProceed = wDimension.IsMeasureDimension
             If wProceed Then
-                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, ImageListMisc.Images(52))
+                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, Me.ImageList16.Images(52))
                 ' In VB, a Nothing description compares equal to "", so it gets no tooltip and
                 ' raises no error.
                 wProceed = wDimension.Description <> "" AndAlso Not wDimension.Description.Equals(wDimension.Caption)
@@ -210,7 +210,7 @@ Partial Public MustInherit Class PivotTable
                     Case wDimension.IsParentChild
                         wImageIndex = 46
                 End Select
-                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, ImageListMisc.Images(wImageIndex))
+                wMenuDDLevel = New ToolStripMenuItem(wDimension.Caption, Me.ImageList16.Images(wImageIndex))
                 wProceed = wDimension.Description <> "" AndAlso Not wDimension.Description.Equals(wDimension.Caption)
                 If wProceed Then
                     wMenuDDLevel.ToolTipText = wDimension.Description

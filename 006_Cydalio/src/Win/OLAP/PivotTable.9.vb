@@ -56,7 +56,7 @@ Namespace Win.OLAP
               Case HierarchyOriginEnum.Calculated
                 IconIndex = 56
             End Select
-            Item = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
+            Item = New ToolStripMenuItem(MyHier.Caption, Me.ImageList16.Images(IconIndex))
             ' The tooltip is set only when the help text says more than the caption does.
             If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
               Item.ToolTipText = MyHier.Description
@@ -95,7 +95,7 @@ Namespace Win.OLAP
       Try
         If MyDimension.HierarchyGroups IsNot Nothing AndAlso MyDimension.HierarchyGroups.Count > 0 Then
           For Each MyGroup As HierarchyGroup In MyDimension.HierarchyGroups
-            Item = New ToolStripMenuItem(MyGroup.Caption, Icons.Images(9))
+            Item = New ToolStripMenuItem(MyGroup.Caption, Me.ImageList16.Images(9))
             Item.Tag = MyGroup
             If MyGroup.Hierarchies.Count > 0 Then
               For Each MyHier As Hierarchy In MyGroup.Hierarchies
@@ -113,7 +113,7 @@ Namespace Win.OLAP
                       Case HierarchyOriginEnum.Calculated
                         IconIndex = 56
                     End Select
-                    Item2 = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
+                    Item2 = New ToolStripMenuItem(MyHier.Caption, Me.ImageList16.Images(IconIndex))
                     If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
                       Item2.ToolTipText = MyHier.Description
                     End If
@@ -144,7 +144,7 @@ Namespace Win.OLAP
                 Case HierarchyOriginEnum.Calculated
                   IconIndex = 56
               End Select
-              Item = New ToolStripMenuItem(MyHier.Caption, Icons.Images(IconIndex))
+              Item = New ToolStripMenuItem(MyHier.Caption, Me.ImageList16.Images(IconIndex))
               If Not String.IsNullOrEmpty(MyHier.Description) AndAlso Not String.Equals(MyHier.Description, MyHier.Caption) Then
                 Item.ToolTipText = MyHier.Description
               End If
