@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
         oGraph = CType(Me.PivotGraph, PivotGraph)
         If oGraph Is Nothing Then Exit Sub
 
-        oGraph.ChartGroups(0).UseVisualEffects = rcbVisualEffectsEnable.Checked
+        oGraph.Chart.ChartGroups(0).UseVisualEffects = rcbVisualEffectsEnable.Checked
         SetVisualEffectsControls()
     End Sub
 
@@ -106,37 +106,37 @@ Partial Public Class PowerPanels
 
         ' While visual effects are off, slider changes are dropped rather than stored, so turning
         ' effects back on does not replay them.
-        If Not oGraph.ChartGroups(0).UseVisualEffects Then Exit Sub
+        If Not oGraph.Chart.ChartGroups(0).UseVisualEffects Then Exit Sub
 
         Try
 
             Select Case True
                 Case MySender Is Me.rnbShapeCornerRadius
-                    oGraph.ChartGroups(0).Shape.CornerRadius = CInt(rnbShapeCornerRadius.Value)
+                    oGraph.Chart.ChartGroups(0).Shape.CornerRadius = CInt(rnbShapeCornerRadius.Value)
                 Case MySender Is Me.rnbShapeBorderWidth
-                    oGraph.ChartGroups(0).Shape.BorderWidth = CInt(rnbShapeBorderWidth.Value)
+                    oGraph.Chart.ChartGroups(0).Shape.BorderWidth = CInt(rnbShapeBorderWidth.Value)
                 Case MySender Is Me.rnbShapeAngle
-                    oGraph.ChartGroups(0).Shape.Angle = CInt(rnbShapeAngle.Value)
+                    oGraph.Chart.ChartGroups(0).Shape.Angle = CInt(rnbShapeAngle.Value)
                 Case MySender Is Me.rnbVisualEffectsOpacity
-                    oGraph.ChartGroups(0).Opacity = CSng(rnbVisualEffectsOpacity.Value)
+                    oGraph.Chart.ChartGroups(0).Opacity = CSng(rnbVisualEffectsOpacity.Value)
                 Case MySender Is Me.rnbVisualEffectsBrightness
-                    oGraph.ChartGroups(0).Lighting.Brightness = CSng(rnbVisualEffectsBrightness.Value)
+                    oGraph.Chart.ChartGroups(0).Lighting.Brightness = CSng(rnbVisualEffectsBrightness.Value)
                 Case MySender Is Me.rnbVisualEffectsContrast
-                    oGraph.ChartGroups(0).Lighting.Contrast = CSng(rnbVisualEffectsContrast.Value)
+                    oGraph.Chart.ChartGroups(0).Lighting.Contrast = CSng(rnbVisualEffectsContrast.Value)
                 Case MySender Is Me.rnbGradientIntensity
-                    oGraph.ChartGroups(0).Gradient.Intensity = CSng(rnbGradientIntensity.Value)
+                    oGraph.Chart.ChartGroups(0).Gradient.Intensity = CSng(rnbGradientIntensity.Value)
                 Case MySender Is Me.rnbGradientAngle
-                    oGraph.ChartGroups(0).Gradient.Angle = CInt(rnbGradientAngle.Value)
+                    oGraph.Chart.ChartGroups(0).Gradient.Angle = CInt(rnbGradientAngle.Value)
                 Case MySender Is Me.rnbShadowOffsetX
-                    oGraph.ChartGroups(0).Shadow.OffsetX = CSng(rnbShadowOffsetX.Value)
+                    oGraph.Chart.ChartGroups(0).Shadow.OffsetX = CSng(rnbShadowOffsetX.Value)
                 Case MySender Is Me.rnbShadowOffsetY
-                    oGraph.ChartGroups(0).Shadow.OffsetY = CSng(rnbShadowOffsetY.Value)
+                    oGraph.Chart.ChartGroups(0).Shadow.OffsetY = CSng(rnbShadowOffsetY.Value)
                 Case MySender Is Me.rnbShadowBlur
-                    oGraph.ChartGroups(0).Shadow.Blur = CSng(rnbShadowBlur.Value)
+                    oGraph.Chart.ChartGroups(0).Shadow.Blur = CSng(rnbShadowBlur.Value)
                 Case MySender Is Me.rnbShadowTransparency
-                    oGraph.ChartGroups(0).Shadow.Transparency = CSng(rnbShadowTransparency.Value)
+                    oGraph.Chart.ChartGroups(0).Shadow.Transparency = CSng(rnbShadowTransparency.Value)
                 Case MySender Is Me.rnbShadowDepth
-                    oGraph.ChartGroups(0).Shadow.Depth = CSng(rnbShadowDepth.Value)
+                    oGraph.Chart.ChartGroups(0).Shadow.Depth = CSng(rnbShadowDepth.Value)
             End Select
 
         Catch ex As Exception

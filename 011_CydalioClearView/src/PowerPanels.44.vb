@@ -99,20 +99,20 @@ Partial Public Class PowerPanels
             Me.chkGraphVisualEffectsShadow.Enabled = True
 
             ' Only the first preset is read, so every control shows Presets(0).
-            Me.numGraphVisualEffectsBorderWidth.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Border.Width
-            Me.numGraphVisualEffectsBorderBrightness.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Border.Brightness
-            Me.numGraphVisualEffectsBorderDarkness.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Border.Darkness
-            Me.numGraphVisualEffectsOpacity.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Opacity
-            Me.numGraphVisualEffectsGlassOpacity.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Glass.Opacity
-            Me.numGraphVisualEffectsGlassSize.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Glass.Size
-            Me.numGraphVisualEffectsLightBrightness.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Light.Brightness
-            Me.numGraphVisualEffectsLightDarkness.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Light.Darkness
-            Me.numGraphVisualEffectsLightSize.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Light.Size
-            Me.numGraphVisualEffectsLightAngle.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Light.Angle
-            Me.numGraphVisualEffectsLightOpacity.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Light.Opacity
-            Me.numGraphVisualEffectsShadowOffset.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Shadow.Offset
-            Me.chkGraphVisualEffectsShadow.Checked = lvarPivotGraph.VisualEffectsData.Presets(0).Shadow.Enabled
-            Me.numGraphVisualEffectsShadowOpacity.Value = lvarPivotGraph.VisualEffectsData.Presets(0).Shadow.Opacity
+            Me.numGraphVisualEffectsBorderWidth.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Border.Width
+            Me.numGraphVisualEffectsBorderBrightness.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Border.Brightness
+            Me.numGraphVisualEffectsBorderDarkness.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Border.Darkness
+            Me.numGraphVisualEffectsOpacity.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Opacity
+            Me.numGraphVisualEffectsGlassOpacity.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Glass.Opacity
+            Me.numGraphVisualEffectsGlassSize.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Glass.Size
+            Me.numGraphVisualEffectsLightBrightness.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Brightness
+            Me.numGraphVisualEffectsLightDarkness.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Darkness
+            Me.numGraphVisualEffectsLightSize.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Size
+            Me.numGraphVisualEffectsLightAngle.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Angle
+            Me.numGraphVisualEffectsLightOpacity.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Opacity
+            Me.numGraphVisualEffectsShadowOffset.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Shadow.Offset
+            Me.chkGraphVisualEffectsShadow.Checked = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Shadow.Enabled
+            Me.numGraphVisualEffectsShadowOpacity.Value = lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Shadow.Opacity
 
             Me.btnGraphVisualEffectsShapeRectangle.Enabled = True
             Me.btnGraphVisualEffectsShapeRoundedCorner.Enabled = True
@@ -123,7 +123,7 @@ Partial Public Class PowerPanels
 
             ' The shape comes from the Light settings as an integer. Only 0, 1 and 2 map to a
             ' button; any other value leaves no shape button pressed.
-            lvarCurrentIndex = CInt(lvarPivotGraph.VisualEffectsData.Presets(0).Light.Shape)
+            lvarCurrentIndex = CInt(lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Shape)
 
             Select Case lvarCurrentIndex
                 Case 0
@@ -136,7 +136,7 @@ Partial Public Class PowerPanels
 
             ' Same rule as the shape: only 0, 1 and 2 press a gradient button, and any other value
             ' leaves all three released.
-            lvarCurrentIndex = CInt(lvarPivotGraph.VisualEffectsData.Presets(0).Light.Gradient)
+            lvarCurrentIndex = CInt(lvarPivotGraph.Chart.VisualEffectsData.Presets(0).Light.Gradient)
 
             Select Case lvarCurrentIndex
                 Case 0

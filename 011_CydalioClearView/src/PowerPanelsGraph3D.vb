@@ -23,21 +23,21 @@ Partial Public Class PowerPanels
     Me.RBGraph3DTypeScatter.Checked = False
     Me.RBGraph3DTypeSurface.Checked = False
     Try
-      If GRP Is Nothing Then Exit Sub
+      If GRP.Chart3D Is Nothing Then Exit Sub
       If MySender Is RBGraph3DTypeBar Then
         ' The type is assigned only when it differs from the current one.
-        If GRP.ChartGroups.ChartType <> Chart3DTypeEnum.Bar Then GRP.ChartGroups.ChartType = Chart3DTypeEnum.Bar
+        If GRP.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Bar Then GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Bar
       ElseIf MySender Is RBGraph3DTypeScatter Then
-        If GRP.ChartGroups.ChartType <> Chart3DTypeEnum.Points Then GRP.ChartGroups.ChartType = Chart3DTypeEnum.Points
+        If GRP.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Points Then GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Points
       ElseIf MySender Is RBGraph3DTypeSurface Then
-        If GRP.ChartGroups.ChartType <> Chart3DTypeEnum.Surface Then GRP.ChartGroups.ChartType = Chart3DTypeEnum.Surface
+        If GRP.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Surface Then GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Surface
       End If
       ' Read back from the chart so that at most one toggle matches its type. Clicking the type
       ' already active leaves it checked, and any type other than these three leaves all
       ' unchecked.
-      Me.RBGraph3DTypeBar.Checked = (GRP.ChartGroups.ChartType = Chart3DTypeEnum.Bar)
-      Me.RBGraph3DTypeScatter.Checked = (GRP.ChartGroups.ChartType = Chart3DTypeEnum.Points)
-      Me.RBGraph3DTypeSurface.Checked = (GRP.ChartGroups.ChartType = Chart3DTypeEnum.Surface)
+      Me.RBGraph3DTypeBar.Checked = (GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Bar)
+      Me.RBGraph3DTypeScatter.Checked = (GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Points)
+      Me.RBGraph3DTypeSurface.Checked = (GRP.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Surface)
     Catch ex As Exception
       Me.RBGraph3DTypeBar.Checked = False
       Me.RBGraph3DTypeScatter.Checked = False
@@ -57,23 +57,23 @@ Partial Public Class PowerPanels
     Me.RBGraph3DZoneMethodContours.Checked = False
     Me.RBGraph3DZoneMethodCells.Checked = False
     Try
-      If GRP Is Nothing Then Exit Sub
+      If GRP.Chart3D Is Nothing Then Exit Sub
 
       If MySender Is Me.RBGraph3DIsContoured Then
         ' Flips the chart's own flag instead of reading the toggle's Checked, so the toggle shows
         ' only what the read-back below finds.
-        GRP.ChartGroups.Contour.IsContoured = (Not GRP.ChartGroups.Contour.IsContoured)
+        GRP.Chart3D.ChartGroups.Contour.IsContoured = (Not GRP.Chart3D.ChartGroups.Contour.IsContoured)
       ElseIf MySender Is Me.RBGraph3DIsZoned Then
-        GRP.ChartGroups.Contour.IsZoned = (Not GRP.ChartGroups.Contour.IsZoned)
+        GRP.Chart3D.ChartGroups.Contour.IsZoned = (Not GRP.Chart3D.ChartGroups.Contour.IsZoned)
       ElseIf MySender Is Me.RBGraph3DZoneMethodContours Then
-        If GRP.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Contours Then GRP.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
+        If GRP.Chart3D.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Contours Then GRP.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
       ElseIf MySender Is Me.RBGraph3DZoneMethodCells Then
-        If GRP.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Cells Then GRP.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
+        If GRP.Chart3D.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Cells Then GRP.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
       End If
-      Me.RBGraph3DIsContoured.Checked = GRP.ChartGroups.Contour.IsContoured
-      Me.RBGraph3DIsZoned.Checked = GRP.ChartGroups.Contour.IsZoned
-      Me.RBGraph3DZoneMethodContours.Checked = (GRP.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours)
-      Me.RBGraph3DZoneMethodCells.Checked = (GRP.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells)
+      Me.RBGraph3DIsContoured.Checked = GRP.Chart3D.ChartGroups.Contour.IsContoured
+      Me.RBGraph3DIsZoned.Checked = GRP.Chart3D.ChartGroups.Contour.IsZoned
+      Me.RBGraph3DZoneMethodContours.Checked = (GRP.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours)
+      Me.RBGraph3DZoneMethodCells.Checked = (GRP.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells)
     Catch ex As Exception
       Me.RBGraph3DIsContoured.Checked = False
       Me.RBGraph3DIsZoned.Checked = False
@@ -95,36 +95,36 @@ Partial Public Class PowerPanels
     Me.RBGraph3DIsShaded.Checked = False
     Try
       Dim ColorValue As Color
-      If GRP Is Nothing Then Exit Sub
+      If GRP.Chart3D Is Nothing Then Exit Sub
       If MySender Is RBGraph3DDepthCue Then
-        GRP.ChartGroups.Elevation.DepthCue = (Not GRP.ChartGroups.Elevation.DepthCue)
+        GRP.Chart3D.ChartGroups.Elevation.DepthCue = (Not GRP.Chart3D.ChartGroups.Elevation.DepthCue)
       ElseIf MySender Is RBGraph3DDropLines Then
-        GRP.ChartGroups.Elevation.DropLines = (Not GRP.ChartGroups.Elevation.DropLines)
+        GRP.Chart3D.ChartGroups.Elevation.DropLines = (Not GRP.Chart3D.ChartGroups.Elevation.DropLines)
       ElseIf MySender Is RBGraph3DIsMeshed Then
-        GRP.ChartGroups.Elevation.IsMeshed = (Not GRP.ChartGroups.Elevation.IsMeshed)
+        GRP.Chart3D.ChartGroups.Elevation.IsMeshed = (Not GRP.Chart3D.ChartGroups.Elevation.IsMeshed)
       ElseIf MySender Is RBGraph3DIsShaded Then
-        GRP.ChartGroups.Elevation.IsShaded = (Not GRP.ChartGroups.Elevation.IsShaded)
+        GRP.Chart3D.ChartGroups.Elevation.IsShaded = (Not GRP.Chart3D.ChartGroups.Elevation.IsShaded)
       ElseIf MySender Is RBGraph3DMeshTopColor Then
-        ColorValue = GRP.ChartGroups.Elevation.MeshTopColor
+        ColorValue = GRP.Chart3D.ChartGroups.Elevation.MeshTopColor
         ' Color.Equals also compares name and known-colour state, so a named colour and the same
         ' ARGB value count as different and are assigned anyway.
-        If Not ColorValue.Equals(Me.RBGraph3DMeshTopColor.Color) Then GRP.ChartGroups.Elevation.MeshTopColor = Me.RBGraph3DMeshTopColor.Color
+        If Not ColorValue.Equals(Me.RBGraph3DMeshTopColor.Color) Then GRP.Chart3D.ChartGroups.Elevation.MeshTopColor = Me.RBGraph3DMeshTopColor.Color
       ElseIf MySender Is RBGraph3DMeshBottomColor Then
-        ColorValue = GRP.ChartGroups.Elevation.MeshBottomColor
-        If Not ColorValue.Equals(Me.RBGraph3DMeshBottomColor.Color) Then GRP.ChartGroups.Elevation.MeshBottomColor = Me.RBGraph3DMeshBottomColor.Color
+        ColorValue = GRP.Chart3D.ChartGroups.Elevation.MeshBottomColor
+        If Not ColorValue.Equals(Me.RBGraph3DMeshBottomColor.Color) Then GRP.Chart3D.ChartGroups.Elevation.MeshBottomColor = Me.RBGraph3DMeshBottomColor.Color
       ElseIf MySender Is RBGraph3DShadedTopColor Then
-        ColorValue = GRP.ChartGroups.Elevation.ShadedTopColor
-        If Not ColorValue.Equals(Me.RBGraph3DShadedTopColor.Color) Then GRP.ChartGroups.Elevation.ShadedTopColor = Me.RBGraph3DShadedTopColor.Color
+        ColorValue = GRP.Chart3D.ChartGroups.Elevation.ShadedTopColor
+        If Not ColorValue.Equals(Me.RBGraph3DShadedTopColor.Color) Then GRP.Chart3D.ChartGroups.Elevation.ShadedTopColor = Me.RBGraph3DShadedTopColor.Color
       ElseIf MySender Is RBGraph3DShadedBottomColor Then
-        ColorValue = GRP.ChartGroups.Elevation.ShadedBottomColor
-        If Not ColorValue.Equals(Me.RBGraph3DShadedBottomColor.Color) Then GRP.ChartGroups.Elevation.ShadedBottomColor = Me.RBGraph3DShadedBottomColor.Color
+        ColorValue = GRP.Chart3D.ChartGroups.Elevation.ShadedBottomColor
+        If Not ColorValue.Equals(Me.RBGraph3DShadedBottomColor.Color) Then GRP.Chart3D.ChartGroups.Elevation.ShadedBottomColor = Me.RBGraph3DShadedBottomColor.Color
       End If
       ' Only the four elevation toggles are synced from the chart here; the colour pickers keep
       ' whatever the user last chose.
-      Me.RBGraph3DDepthCue.Checked = GRP.ChartGroups.Elevation.DepthCue
-      Me.RBGraph3DDropLines.Checked = GRP.ChartGroups.Elevation.DropLines
-      Me.RBGraph3DIsMeshed.Checked = GRP.ChartGroups.Elevation.IsMeshed
-      Me.RBGraph3DIsShaded.Checked = GRP.ChartGroups.Elevation.IsShaded
+      Me.RBGraph3DDepthCue.Checked = GRP.Chart3D.ChartGroups.Elevation.DepthCue
+      Me.RBGraph3DDropLines.Checked = GRP.Chart3D.ChartGroups.Elevation.DropLines
+      Me.RBGraph3DIsMeshed.Checked = GRP.Chart3D.ChartGroups.Elevation.IsMeshed
+      Me.RBGraph3DIsShaded.Checked = GRP.Chart3D.ChartGroups.Elevation.IsShaded
     Catch ex As Exception
       Me.RBGraph3DDepthCue.Checked = False
       Me.RBGraph3DDropLines.Checked = False

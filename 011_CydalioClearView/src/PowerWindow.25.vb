@@ -82,21 +82,21 @@ Partial Public Class PowerWindow
             ' None hides only the ticks and leaves Compass as it was. Choosing Left or Right later
             ' sets Compass again.
             Case MySender Is Me.RTBAxisYLabelsNone
-                Me.PivotGraph.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
-                Me.PivotGraph.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
-                Me.PivotGraph.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.Chart.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
+                Me.PivotGraph.Chart.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
+                Me.PivotGraph.Chart.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
                 Me.RTBAxisYLabelsNone.Pressed = True
             Case MySender Is Me.RTBAxisYLabelsLeft
-                Me.PivotGraph.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
-                Me.PivotGraph.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
-                Me.PivotGraph.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.Outside
-                Me.PivotGraph.AxisY.Compass = C1.Win.C1Chart.CompassEnum.West
+                Me.PivotGraph.Chart.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                Me.PivotGraph.Chart.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.Chart.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.Chart.AxisY.Compass = C1.Win.C1Chart.CompassEnum.West
                 Me.RTBAxisYLabelsLeft.Pressed = True
             Case MySender Is Me.RTBAxisYLabelsRight
-                Me.PivotGraph.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
-                Me.PivotGraph.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
-                Me.PivotGraph.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.Outside
-                Me.PivotGraph.AxisY.Compass = C1.Win.C1Chart.CompassEnum.East
+                Me.PivotGraph.Chart.AxisY.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
+                Me.PivotGraph.Chart.AxisY.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.Chart.AxisY.TickMinor = C1.Win.C1Chart.TickMarksEnum.Outside
+                Me.PivotGraph.Chart.AxisY.Compass = C1.Win.C1Chart.CompassEnum.East
                 Me.RTBAxisYLabelsRight.Pressed = True
         End Select
     End Sub
@@ -171,7 +171,7 @@ Partial Public Class PowerWindow
         Select Case True
             Case MySender Is Me.RTBAxisYHideTitle
                 ' Hiding only empties the text. Alignment and TextVertical keep their last values.
-                Me.PivotGraph.AxisY.Text = String.Empty
+                Me.PivotGraph.Chart.AxisY.Text = String.Empty
                 Me.RTBAxisYHideTitle.Pressed = True
             Case MySender Is Me.RTBAxisYTitleFar
                 ' The Hide button clears the title, so each visible placement reloads the caption
@@ -179,28 +179,28 @@ Partial Public Class PowerWindow
                 ' still be empty.
                 Dim PGD As Cydalio.Olap.Data.PivotGraphData = CType(Me.PivotGraph.GraphData, Cydalio.Olap.Data.PivotGraphData)
                 If Not PGD Is Nothing Then
-                    Me.PivotGraph.AxisY.Text = PGD.Caption
+                    Me.PivotGraph.Chart.AxisY.Text = PGD.Caption
                 End If
-                Me.PivotGraph.AxisY.Alignment = System.Drawing.StringAlignment.Far
-                Me.PivotGraph.AxisY.TextVertical = False
+                Me.PivotGraph.Chart.AxisY.Alignment = System.Drawing.StringAlignment.Far
+                Me.PivotGraph.Chart.AxisY.TextVertical = False
                 Me.RTBAxisYTitleFar.Pressed = True
             Case MySender Is Me.RTBAxisYTitleCenter
                 Dim PGD As Cydalio.Olap.Data.PivotGraphData = CType(Me.PivotGraph.GraphData, Cydalio.Olap.Data.PivotGraphData)
                 If Not PGD Is Nothing Then
-                    Me.PivotGraph.AxisY.Text = PGD.Caption
+                    Me.PivotGraph.Chart.AxisY.Text = PGD.Caption
                 End If
-                Me.PivotGraph.AxisY.Alignment = System.Drawing.StringAlignment.Center
-                Me.PivotGraph.AxisY.TextVertical = False
+                Me.PivotGraph.Chart.AxisY.Alignment = System.Drawing.StringAlignment.Center
+                Me.PivotGraph.Chart.AxisY.TextVertical = False
                 Me.RTBAxisYTitleCenter.Pressed = True
             Case MySender Is Me.RTBAxisYTitleVertical
                 Dim PGD As Cydalio.Olap.Data.PivotGraphData = CType(Me.PivotGraph.GraphData, Cydalio.Olap.Data.PivotGraphData)
                 If Not PGD Is Nothing Then
-                    Me.PivotGraph.AxisY.Text = PGD.Caption
+                    Me.PivotGraph.Chart.AxisY.Text = PGD.Caption
                 End If
                 ' The vertical title is centred along the axis. The only difference from Center is
                 ' TextVertical.
-                Me.PivotGraph.AxisY.Alignment = System.Drawing.StringAlignment.Center
-                Me.PivotGraph.AxisY.TextVertical = True
+                Me.PivotGraph.Chart.AxisY.Alignment = System.Drawing.StringAlignment.Center
+                Me.PivotGraph.Chart.AxisY.TextVertical = True
                 Me.RTBAxisYTitleVertical.Pressed = True
         End Select
     End Sub

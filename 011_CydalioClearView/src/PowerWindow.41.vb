@@ -39,9 +39,9 @@ Partial Class PowerWindow
         ' chart rejects them.
         If Not ctl3D.Chart Is Nothing Then
             Try
-                ctl3D.ChartArea.View3D.Depth = ctl3D.Settings.Graph.View3D.Depth
-                ctl3D.ChartArea.View3D.Elevation = ctl3D.Settings.Graph.View3D.Elevation
-                ctl3D.ChartArea.View3D.Rotation = ctl3D.Settings.Graph.View3D.Rotation
+                ctl3D.Chart.ChartArea.View3D.Depth = ctl3D.Settings.Graph.View3D.Depth
+                ctl3D.Chart.ChartArea.View3D.Elevation = ctl3D.Settings.Graph.View3D.Elevation
+                ctl3D.Chart.ChartArea.View3D.Rotation = ctl3D.Settings.Graph.View3D.Rotation
             Catch ex As Exception
             End Try
         End If
@@ -72,7 +72,7 @@ Partial Class PowerWindow
             End If
 
             If Not C1Pivot.Chart Is Nothing Then
-                C1Pivot.ChartArea.Style.ForeColor = Me.rnbGraphForegroundFill.Value
+                C1Pivot.Chart.ChartArea.Style.ForeColor = Me.rnbGraphForegroundFill.Value
             End If
 
         Catch ex As Exception

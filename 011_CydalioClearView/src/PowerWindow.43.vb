@@ -53,7 +53,7 @@ Partial Public Class PowerWindow
 
         ' With visual effects off, neither the chart nor the buttons change, and the old check
         ' marks stay.
-        If Not MyGraph.VisualEffectsData(0).Enabled Then
+        If Not MyGraph.Chart.VisualEffectsData(0).Enabled Then
             Exit Sub
         End If
 
@@ -71,34 +71,34 @@ Partial Public Class PowerWindow
             Case MySender Is Me.RTBVisualEffectsGradientShapeFlat
                 ' A value is written only when it differs, so pressing the already active
                 ' button assigns nothing.
-                If MyGraph.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.Flat Then
-                    MyGraph.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.Flat
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.Flat Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.Flat
                 End If
             Case MySender Is Me.RTBVisualEffectsGradientShapeHighLight
-                If MyGraph.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.HighLight Then
-                    MyGraph.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.HighLight
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.HighLight Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.HighLight
                 End If
             Case MySender Is Me.RTBVisualEffectsGradientShapeLowLight
-                If MyGraph.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.LowLight Then
-                    MyGraph.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.LowLight
+                If MyGraph.Chart.VisualEffectsData(0).Light.Gradient <> C1.Win.C1Chart.LightGradientEnum.LowLight Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Gradient = C1.Win.C1Chart.LightGradientEnum.LowLight
                 End If
             Case MySender Is Me.RTBVisualEffectsShapeOval
-                If MyGraph.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Oval Then
-                    MyGraph.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Oval
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Oval Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Oval
                 End If
             Case MySender Is Me.RTBVisualEffectsShapeRectangle
-                If MyGraph.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Rectangle Then
-                    MyGraph.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Rectangle
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.Rectangle Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.Rectangle
                 End If
             Case MySender Is Me.RTBVisualEffectsShapeNone
-                If MyGraph.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.None Then
-                    MyGraph.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.None
+                If MyGraph.Chart.VisualEffectsData(0).Light.Shape <> C1.Win.C1Chart.LightShapeEnum.None Then
+                    MyGraph.Chart.VisualEffectsData(0).Light.Shape = C1.Win.C1Chart.LightShapeEnum.None
                 End If
         End Select
 
         ' A gradient or shape value outside these cases leaves that whole button set
         ' unchecked.
-        Select Case MyGraph.VisualEffectsData(0).Light.Gradient
+        Select Case MyGraph.Chart.VisualEffectsData(0).Light.Gradient
             Case C1.Win.C1Chart.LightGradientEnum.Flat
                 Me.RTBVisualEffectsGradientShapeFlat.Checked = True
             Case C1.Win.C1Chart.LightGradientEnum.HighLight
@@ -107,7 +107,7 @@ Partial Public Class PowerWindow
                 Me.RTBVisualEffectsGradientShapeLowLight.Checked = True
         End Select
 
-        Select Case MyGraph.VisualEffectsData(0).Light.Shape
+        Select Case MyGraph.Chart.VisualEffectsData(0).Light.Shape
             Case C1.Win.C1Chart.LightShapeEnum.Oval
                 Me.RTBVisualEffectsShapeOval.Checked = True
             Case C1.Win.C1Chart.LightShapeEnum.None

@@ -71,7 +71,7 @@ Partial Public Class PowerWindow
             ' The chart type is read as an Integer and compared against Chart3DTypeEnum
             ' values. Types other than Scatter, Bar and Surface leave all three buttons
             ' unchecked.
-            intGraphType = MyPivotGraph.ChartGroups.ChartType
+            intGraphType = MyPivotGraph.Chart3D.ChartGroups.ChartType
 
             Select Case intGraphType
                 Case C1.Win.C1Chart3D.Chart3DTypeEnum.Scatter
@@ -86,27 +86,27 @@ Partial Public Class PowerWindow
                 Case Else
             End Select
 
-            Me.RBGraph3DIsContoured.Checked = MyPivotGraph.ChartGroups.Contour.IsContoured
-            Me.RBGraph3DIsZoned.Checked = MyPivotGraph.ChartGroups.Contour.IsZoned
+            Me.RBGraph3DIsContoured.Checked = MyPivotGraph.Chart3D.ChartGroups.Contour.IsContoured
+            Me.RBGraph3DIsZoned.Checked = MyPivotGraph.Chart3D.ChartGroups.Contour.IsZoned
             ' Each zone method toggle is set by its own equality test, so at most one of the
             ' two ends up checked.
-            Me.RBGraph3DZoneMethodContours.Checked = MyPivotGraph.ChartGroups.Contour.ZoneMethod = C1.Win.C1Chart3D.ZoneMethodEnum.Contours
-            Me.RBGraph3DZoneMethodCells.Checked = MyPivotGraph.ChartGroups.Contour.ZoneMethod = C1.Win.C1Chart3D.ZoneMethodEnum.Cells
+            Me.RBGraph3DZoneMethodContours.Checked = MyPivotGraph.Chart3D.ChartGroups.Contour.ZoneMethod = C1.Win.C1Chart3D.ZoneMethodEnum.Contours
+            Me.RBGraph3DZoneMethodCells.Checked = MyPivotGraph.Chart3D.ChartGroups.Contour.ZoneMethod = C1.Win.C1Chart3D.ZoneMethodEnum.Cells
 
-            RBGraph3DDepthCue.Checked = MyPivotGraph.ChartGroups.Elevation.DepthCue
-            Me.RBGraph3DDropLines.Checked = MyPivotGraph.ChartGroups.Elevation.DropLines
+            RBGraph3DDepthCue.Checked = MyPivotGraph.Chart3D.ChartGroups.Elevation.DepthCue
+            Me.RBGraph3DDropLines.Checked = MyPivotGraph.Chart3D.ChartGroups.Elevation.DropLines
 
-            RBGraph3DIsMeshed.Checked = MyPivotGraph.ChartGroups.Elevation.IsMeshed
-            Me.RBGraph3DIsShaded.Checked = MyPivotGraph.ChartGroups.Elevation.IsShaded
-            Me.RBGraph3DMeshBottomColor.Color = MyPivotGraph.ChartGroups.Elevation.MeshBottomColor
-            Me.RBGraph3DMeshTopColor.Color = MyPivotGraph.ChartGroups.Elevation.MeshTopColor
+            RBGraph3DIsMeshed.Checked = MyPivotGraph.Chart3D.ChartGroups.Elevation.IsMeshed
+            Me.RBGraph3DIsShaded.Checked = MyPivotGraph.Chart3D.ChartGroups.Elevation.IsShaded
+            Me.RBGraph3DMeshBottomColor.Color = MyPivotGraph.Chart3D.ChartGroups.Elevation.MeshBottomColor
+            Me.RBGraph3DMeshTopColor.Color = MyPivotGraph.Chart3D.ChartGroups.Elevation.MeshTopColor
 
             'color schema
-            Me.RBGraph3DShadedBottomColor.Color = MyPivotGraph.ChartGroups.Elevation.ShadedBottomColor
-            Me.RBGraph3DShadedTopColor.Color = MyPivotGraph.ChartGroups.Elevation.ShadedTopColor
+            Me.RBGraph3DShadedBottomColor.Color = MyPivotGraph.Chart3D.ChartGroups.Elevation.ShadedBottomColor
+            Me.RBGraph3DShadedTopColor.Color = MyPivotGraph.Chart3D.ChartGroups.Elevation.ShadedTopColor
 
-            Me.RBGraph3DSurfaceIsColumnMeshShowing.Checked = MyPivotGraph.ChartGroups.Surface.IsColumnMeshShowing
-            RBGraph3DSurfaceIsRowMeshShowing.Checked = MyPivotGraph.ChartGroups.Surface.IsRowMeshShowing
+            Me.RBGraph3DSurfaceIsColumnMeshShowing.Checked = MyPivotGraph.Chart3D.ChartGroups.Surface.IsColumnMeshShowing
+            RBGraph3DSurfaceIsRowMeshShowing.Checked = MyPivotGraph.Chart3D.ChartGroups.Surface.IsRowMeshShowing
 
             ' Ceiling and floor contour and zone settings come from the chart area view, not
             ' from the chart groups.

@@ -48,26 +48,26 @@ Partial Public Class PowerWindow
             If MySender Is RBGraph3DTypeBar Then
                 ' The type is assigned only when it differs, so clicking the active type just
                 ' re-checks its button.
-                bNeedRedraw = p3.ChartGroups.ChartType <> Chart3DTypeEnum.Bar
+                bNeedRedraw = p3.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Bar
                 If bNeedRedraw Then
-                    p3.ChartGroups.ChartType = Chart3DTypeEnum.Bar
+                    p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Bar
                 End If
             ElseIf MySender Is RBGraph3DTypeScatter Then
-                bNeedRedraw = p3.ChartGroups.ChartType <> Chart3DTypeEnum.Scatter
+                bNeedRedraw = p3.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Scatter
                 If bNeedRedraw Then
-                    p3.ChartGroups.ChartType = Chart3DTypeEnum.Scatter
+                    p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Scatter
                 End If
             ElseIf MySender Is RBGraph3DTypeSurface Then
-                bNeedRedraw = p3.ChartGroups.ChartType <> Chart3DTypeEnum.Surface
+                bNeedRedraw = p3.Chart3D.ChartGroups.ChartType <> Chart3DTypeEnum.Surface
                 If bNeedRedraw Then
-                    p3.ChartGroups.ChartType = Chart3DTypeEnum.Surface
+                    p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Surface
                 End If
             End If
             ' Button state is read back from the chart rather than taken from the click, because
             ' the ribbon has already flipped the clicked toggle.
-            RBGraph3DTypeBar.Checked = p3.ChartGroups.ChartType = Chart3DTypeEnum.Bar
-            RBGraph3DTypeScatter.Checked = p3.ChartGroups.ChartType = Chart3DTypeEnum.Scatter
-            RBGraph3DTypeSurface.Checked = p3.ChartGroups.ChartType = Chart3DTypeEnum.Surface
+            RBGraph3DTypeBar.Checked = p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Bar
+            RBGraph3DTypeScatter.Checked = p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Scatter
+            RBGraph3DTypeSurface.Checked = p3.Chart3D.ChartGroups.ChartType = Chart3DTypeEnum.Surface
         Catch ex As Exception
             RBGraph3DTypeBar.Checked = False
             RBGraph3DTypeScatter.Checked = False
@@ -91,22 +91,22 @@ Partial Public Class PowerWindow
             If MySender Is RBGraph3DIsContoured Then
                 ' Flips the chart's own flag rather than copying the button's Checked value, which
                 ' the clearing above has already overwritten.
-                p3.ChartGroups.Contour.IsContoured = Not p3.ChartGroups.Contour.IsContoured
+                p3.Chart3D.ChartGroups.Contour.IsContoured = Not p3.Chart3D.ChartGroups.Contour.IsContoured
             ElseIf MySender Is RBGraph3DIsZoned Then
-                p3.ChartGroups.Contour.IsZoned = Not p3.ChartGroups.Contour.IsZoned
+                p3.Chart3D.ChartGroups.Contour.IsZoned = Not p3.Chart3D.ChartGroups.Contour.IsZoned
             ElseIf MySender Is RBGraph3DZoneMethodContours Then
-                If p3.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Contours Then
-                    p3.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
+                If p3.Chart3D.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Contours Then
+                    p3.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
                 End If
             ElseIf MySender Is RBGraph3DZoneMethodCells Then
-                If p3.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Cells Then
-                    p3.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
+                If p3.Chart3D.ChartGroups.Contour.ZoneMethod <> ZoneMethodEnum.Cells Then
+                    p3.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
                 End If
             End If
-            RBGraph3DIsContoured.Checked = p3.ChartGroups.Contour.IsContoured
-            RBGraph3DIsZoned.Checked = p3.ChartGroups.Contour.IsZoned
-            RBGraph3DZoneMethodContours.Checked = p3.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
-            RBGraph3DZoneMethodCells.Checked = p3.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
+            RBGraph3DIsContoured.Checked = p3.Chart3D.ChartGroups.Contour.IsContoured
+            RBGraph3DIsZoned.Checked = p3.Chart3D.ChartGroups.Contour.IsZoned
+            RBGraph3DZoneMethodContours.Checked = p3.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Contours
+            RBGraph3DZoneMethodCells.Checked = p3.Chart3D.ChartGroups.Contour.ZoneMethod = ZoneMethodEnum.Cells
         Catch ex As Exception
             RBGraph3DIsContoured.Checked = False
             RBGraph3DIsZoned.Checked = False
@@ -139,62 +139,62 @@ Partial Public Class PowerWindow
 
             If MySender Is RBGraph3DDepthCue Then
 
-                p3.ChartGroups.Elevation.DepthCue = Not p3.ChartGroups.Elevation.DepthCue
+                p3.Chart3D.ChartGroups.Elevation.DepthCue = Not p3.Chart3D.ChartGroups.Elevation.DepthCue
 
             ElseIf MySender Is RBGraph3DDropLines Then
 
-                p3.ChartGroups.Elevation.DropLines = Not p3.ChartGroups.Elevation.DropLines
+                p3.Chart3D.ChartGroups.Elevation.DropLines = Not p3.Chart3D.ChartGroups.Elevation.DropLines
 
             ElseIf MySender Is RBGraph3DIsMeshed Then
 
-                p3.ChartGroups.Elevation.IsMeshed = Not p3.ChartGroups.Elevation.IsMeshed
+                p3.Chart3D.ChartGroups.Elevation.IsMeshed = Not p3.Chart3D.ChartGroups.Elevation.IsMeshed
 
             ElseIf MySender Is RBGraph3DIsShaded Then
 
-                p3.ChartGroups.Elevation.IsShaded = Not p3.ChartGroups.Elevation.IsShaded
+                p3.Chart3D.ChartGroups.Elevation.IsShaded = Not p3.Chart3D.ChartGroups.Elevation.IsShaded
 
             ElseIf MySender Is RBGraph3DMeshBottomColor Then
 
-                clr = p3.ChartGroups.Elevation.MeshBottomColor
+                clr = p3.Chart3D.ChartGroups.Elevation.MeshBottomColor
                 ' Color.Equals also compares whether a colour is named, so a named colour and an
                 ' unnamed one with the same ARGB value count as different and get reassigned.
                 bNeedRedraw = Not clr.Equals(RBGraph3DMeshBottomColor.Color)
                 If bNeedRedraw Then
-                    p3.ChartGroups.Elevation.MeshBottomColor = RBGraph3DMeshBottomColor.Color
+                    p3.Chart3D.ChartGroups.Elevation.MeshBottomColor = RBGraph3DMeshBottomColor.Color
                 End If
 
             ElseIf MySender Is RBGraph3DMeshTopColor Then
 
-                clr = p3.ChartGroups.Elevation.MeshTopColor
+                clr = p3.Chart3D.ChartGroups.Elevation.MeshTopColor
                 bNeedRedraw = Not clr.Equals(RBGraph3DMeshTopColor.Color)
                 If bNeedRedraw Then
-                    p3.ChartGroups.Elevation.MeshTopColor = RBGraph3DMeshTopColor.Color
+                    p3.Chart3D.ChartGroups.Elevation.MeshTopColor = RBGraph3DMeshTopColor.Color
                 End If
 
             ElseIf MySender Is RBGraph3DShadedBottomColor Then
 
-                clr = p3.ChartGroups.Elevation.ShadedBottomColor
+                clr = p3.Chart3D.ChartGroups.Elevation.ShadedBottomColor
                 bNeedRedraw = Not clr.Equals(RBGraph3DShadedBottomColor.Color)
                 If bNeedRedraw Then
-                    p3.ChartGroups.Elevation.ShadedBottomColor = RBGraph3DShadedBottomColor.Color
+                    p3.Chart3D.ChartGroups.Elevation.ShadedBottomColor = RBGraph3DShadedBottomColor.Color
                 End If
 
             ElseIf MySender Is RBGraph3DShadedTopColor Then
 
-                clr = p3.ChartGroups.Elevation.ShadedTopColor
+                clr = p3.Chart3D.ChartGroups.Elevation.ShadedTopColor
                 bNeedRedraw = Not clr.Equals(RBGraph3DShadedTopColor.Color)
                 If bNeedRedraw Then
-                    p3.ChartGroups.Elevation.ShadedTopColor = RBGraph3DShadedTopColor.Color
+                    p3.Chart3D.ChartGroups.Elevation.ShadedTopColor = RBGraph3DShadedTopColor.Color
                 End If
 
             End If
 
             ' Also reached after a colour change, so picking a colour refreshes the toggle buttons
             ' as well.
-            RBGraph3DDepthCue.Checked = p3.ChartGroups.Elevation.DepthCue
-            RBGraph3DDropLines.Checked = p3.ChartGroups.Elevation.DropLines
-            RBGraph3DIsMeshed.Checked = p3.ChartGroups.Elevation.IsMeshed
-            RBGraph3DIsShaded.Checked = p3.ChartGroups.Elevation.IsShaded
+            RBGraph3DDepthCue.Checked = p3.Chart3D.ChartGroups.Elevation.DepthCue
+            RBGraph3DDropLines.Checked = p3.Chart3D.ChartGroups.Elevation.DropLines
+            RBGraph3DIsMeshed.Checked = p3.Chart3D.ChartGroups.Elevation.IsMeshed
+            RBGraph3DIsShaded.Checked = p3.Chart3D.ChartGroups.Elevation.IsShaded
 
         Catch ex As Exception
             RBGraph3DDepthCue.Checked = False
