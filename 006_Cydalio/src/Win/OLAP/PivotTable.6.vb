@@ -39,14 +39,14 @@ Namespace Win.OLAP
                             Return 0
                     End Select
                 Else
-                    If StaticPivot Is Nothing Then
+                    If PivotData Is Nothing Then
                         Return 0
                     End If
                     ' Axis 0 gives the column header rows. With 2 hierarchies and
                     ' FixedRowHeaderCount 1, this returns 3. Without axis 0 it returns 0, not the
                     ' header count.
-                    If StaticPivot.StaticAxies.Count > 0 Then
-                        Return StaticPivot.StaticAxies(0).Hierarchies.Count + FixedRowHeaderCount
+                    If PivotData.PivotAxes.Count > 0 Then
+                        Return PivotData.PivotAxes(0).PivotHierarchies.Count + FixedRowHeaderCount
                     Else
                         Return 0
                     End If
@@ -75,13 +75,13 @@ Namespace Win.OLAP
                             Return FixedColumnHeaderCount
                     End Select
                 Else
-                    If StaticPivot Is Nothing Then
+                    If PivotData Is Nothing Then
                         Return 0
                     End If
                     ' Axis 1 gives the row header columns. Without it, only FixedColumnHeaderCount
                     ' is returned, unlike FixedRowCount, which drops to 0.
-                    If StaticPivot.StaticAxies.Count > 1 Then
-                        Return StaticPivot.StaticAxies(1).Hierarchies.Count + FixedColumnHeaderCount
+                    If PivotData.PivotAxes.Count > 1 Then
+                        Return PivotData.PivotAxes(1).PivotHierarchies.Count + FixedColumnHeaderCount
                     Else
                         Return FixedColumnHeaderCount
                     End If
@@ -158,19 +158,19 @@ Namespace Win.OLAP
 
         Public ReadOnly Property MeasureAxis() As PivotAxisIndex
             Get
-                ' The measure axis comes from DataPivot in DataCenterView and from StaticPivot
-                ' otherwise. Without that pivot it is NoAxis.
+                ' The measure axis comes from DataPivot in DataCenterView and from PivotData
+                ' otherwise. Without that pivot it is AxisIndexUndefined.
                 If QueryUsageMode = QueryUsageMode.DataCenterView Then
                     If DataPivot Is Nothing Then
-                        Return PivotAxisIndex.NoAxis
+                        Return PivotAxisIndex.AxisIndexUndefined
                     Else
                         Return DataPivot.AxisIndex
                     End If
                 Else
-                    If StaticPivot Is Nothing Then
-                        Return PivotAxisIndex.NoAxis
+                    If PivotData Is Nothing Then
+                        Return PivotAxisIndex.AxisIndexUndefined
                     Else
-                        Return StaticPivot.ValAxisIndex
+                        Return PivotData.MeasureAxis
                     End If
                 End If
             End Get
@@ -178,11 +178,11 @@ Namespace Win.OLAP
 
         Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
             Get
-                ' Cube always comes from StaticPivot, even in DataCenterView.
-                If Me.StaticPivot Is Nothing Then
+                ' Cube always comes from PivotData, even in DataCenterView.
+                If Me.PivotData Is Nothing Then
                     Return Nothing
                 Else
-                    Return Me.StaticPivot.Cube
+                    Return Me.PivotData.Cube
                 End If
             End Get
         End Property
@@ -204,7 +204,7 @@ Namespace Win.OLAP
                 If mMeasures Is Nothing OrElse mMeasures.Count <= 0 Then Return False
 
                 For Each mMeasure As PivotMeasure In mMeasures
-                    If mMeasure.IsDistribution Then
+                    If mMeasure.IsDistributionDefined Then
                         Return True
                     End If
                 Next
@@ -221,7 +221,7 @@ Namespace Win.OLAP
                 If mMeasures Is Nothing OrElse mMeasures.Count <= 0 Then Return False
 
                 For Each mMeasure As PivotMeasure In mMeasures
-                    If mMeasure.IsSegmentation Then
+                    If mMeasure.IsSegmentationDefined Then
                         Return True
                     End If
                 Next
