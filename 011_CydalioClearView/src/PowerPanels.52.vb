@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
                         mvarCulture = New Globalization.CultureInfo("ms-BN")
                     Case Constants.LanguageEnum.Macedonian
                         mvarCulture = New Globalization.CultureInfo("mk-MK")
-                    Case Constants.LanguageEnum.Norwegian_Bokmål
+                    Case Constants.LanguageEnum.Norwegian_Bokmal
                         mvarCulture = New Globalization.CultureInfo("nb-NO")
                     Case Constants.LanguageEnum.Norwegian_Nynorsk
                         mvarCulture = New Globalization.CultureInfo("nn-NO")

@@ -3288,9 +3288,162 @@ Partial Class PowerPanels
         Me.RGGraphLegend.Name = "RGGraphLegend"
         Me.RGGraphLegend.Text = "Legend"
         Me.RTGraph.Groups.Add(Me.RGGraphLegend)
+        '
+        'RTStartPage
+        '
+        Me.RTStartPage = New C1.Win.C1Ribbon.RibbonTab()
+        Me.RTStartPage.Name = "RTStartPage"
+        Me.RTStartPage.Text = "Start Page"
+        Me.CPRibbon.Tabs.Add(Me.RTStartPage)
+        '
+        'RTPivotTable
+        '
+        Me.RTPivotTable = New C1.Win.C1Ribbon.RibbonTab()
+        Me.RTPivotTable.Name = "RTPivotTable"
+        Me.RTPivotTable.Text = "Pivot Table"
+        Me.CPRibbon.Tabs.Add(Me.RTPivotTable)
+        '
+        'RTDAXTable
+        '
+        Me.RTDAXTable = New C1.Win.C1Ribbon.RibbonTab()
+        Me.RTDAXTable.Name = "RTDAXTable"
+        Me.RTDAXTable.Text = "DAX Table"
+        Me.CPRibbon.Tabs.Add(Me.RTDAXTable)
+        '
+        'RTRankTrend
+        '
+        Me.RTRankTrend = New C1.Win.C1Ribbon.RibbonTab()
+        Me.RTRankTrend.Name = "RTRankTrend"
+        Me.RTRankTrend.Text = "Rank Trend"
+        Me.CPRibbon.Tabs.Add(Me.RTRankTrend)
+        '
+        'RTSQLTable
+        '
+        Me.RTSQLTable = New C1.Win.C1Ribbon.RibbonTab()
+        Me.RTSQLTable.Name = "RTSQLTable"
+        Me.RTSQLTable.Text = "SQL Table"
+        Me.CPRibbon.Tabs.Add(Me.RTSQLTable)
+        '
+        'RSFormat
+        '
+        Me.RSFormat = New C1.Win.C1Ribbon.RibbonSeparator()
+        Me.RSFormat.Name = "RSFormat"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RSFormat)
+        '
+        'RMFormatColors
+        '
+        Me.RMFormatColors = New C1.Win.C1Ribbon.RibbonMenu()
+        Me.RMFormatColors.Name = "RMFormatColors"
+        Me.RMFormatColors.Text = "Colors"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RMFormatColors)
+        '
+        'RMFormatIcons
+        '
+        Me.RMFormatIcons = New C1.Win.C1Ribbon.RibbonMenu()
+        Me.RMFormatIcons.Name = "RMFormatIcons"
+        Me.RMFormatIcons.Text = "Icons"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RMFormatIcons)
+        '
+        'RMFormatBars
+        '
+        Me.RMFormatBars = New C1.Win.C1Ribbon.RibbonMenu()
+        Me.RMFormatBars.Name = "RMFormatBars"
+        Me.RMFormatBars.Text = "Bars"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RMFormatBars)
+        '
+        'RBFormatEdit
+        '
+        Me.RBFormatEdit = New C1.Win.C1Ribbon.RibbonButton()
+        Me.RBFormatEdit.Name = "RBFormatEdit"
+        Me.RBFormatEdit.Text = "Edit"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RBFormatEdit)
+        '
+        'RBFormatClear
+        '
+        Me.RBFormatClear = New C1.Win.C1Ribbon.RibbonButton()
+        Me.RBFormatClear.Name = "RBFormatClear"
+        Me.RBFormatClear.Text = "Clear"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RBFormatClear)
+        '
+        'RBFormatApply
+        '
+        Me.RBFormatApply = New C1.Win.C1Ribbon.RibbonButton()
+        Me.RBFormatApply.Name = "RBFormatApply"
+        Me.RBFormatApply.Text = "Apply"
+        Me.RGConditionalSelectedMeasure.Items.Add(Me.RBFormatApply)
+        '
+        'lblWelcome
+        '
+        Me.lblWelcome = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.lblWelcome.Name = "lblWelcome"
+        Me.lblWelcome.Text = "Welcome to @Title - @Description"
+        Me.RSBStartPage.Items.Add(Me.lblWelcome)
+        '
+        'menuHelp_LanguageButtonGroup
+        '
+        Me.menuHelp_LanguageButtonGroup = New C1.Win.C1Ribbon.RibbonToggleGroup()
+        Me.menuHelp_LanguageButtonGroup.Name = "menuHelp_LanguageButtonGroup"
+        Me.RMHelp.Items.Add(Me.menuHelp_LanguageButtonGroup)
+        ' One button per LanguageEnum value, in the enum's order: OnLanguageChanged presses the
+        ' button at the language's numeric value. Languages without a menu handler stay hidden.
+        Dim LanguageButtons As New List(Of C1.Win.C1Ribbon.RibbonButton)
+        For MyIndex As Integer = 0 To CInt(Cydalio.Common.Constants.LanguageEnum.Arabic)
+            LanguageButtons.Add(New C1.Win.C1Ribbon.RibbonButton([Enum].GetName(GetType(Cydalio.Common.Constants.LanguageEnum), MyIndex)) With {.Visible = False})
+            Me.menuHelp_LanguageButtonGroup.Items.Add(LanguageButtons(MyIndex))
+        Next
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.English).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.English).Click, AddressOf Me.OnLanguageEnglish
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Croatian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Croatian).Click, AddressOf Me.OnLanguageCroatian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.German).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.German).Click, AddressOf Me.OnLanguageGerman
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.French).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.French).Click, AddressOf Me.OnLanguageFrench
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Italian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Italian).Click, AddressOf Me.OnLanguageItalian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Danish).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Danish).Click, AddressOf Me.OnLanguageDanish
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Swedish).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Swedish).Click, AddressOf Me.OnLanguageSwedish
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Polish).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Polish).Click, AddressOf Me.OnLanguagePolish
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Romanian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Romanian).Click, AddressOf Me.OnLanguageRomanian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Russian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Russian).Click, AddressOf Me.OnLanguageRussian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Czech).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Czech).Click, AddressOf Me.OnLanguageCzech
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Slovenian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Slovenian).Click, AddressOf Me.OnLanguageSlovenian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Macedonian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Macedonian).Click, AddressOf Me.OnLanguageMacedonian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Serbian).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Serbian).Click, AddressOf Me.OnLanguageSerbian
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Portuguese_Brazil).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Portuguese_Brazil).Click, AddressOf Me.OnLanguagePortuguese_Brazil
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Portuguese_Portugal).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Portuguese_Portugal).Click, AddressOf Me.OnLanguagePortuguese_Portugal
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Dutch_Belgium).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Dutch_Belgium).Click, AddressOf Me.OnLanguageDutch_Belgium
+        LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Dutch_Netherlands).Visible = True
+        AddHandler LanguageButtons(Cydalio.Common.Constants.LanguageEnum.Dutch_Netherlands).Click, AddressOf Me.OnLanguageDutch_Netherlands
     End Sub
 
 #End Region
+    Friend WithEvents RTStartPage As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RTPivotTable As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RTDAXTable As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RTRankTrend As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RTSQLTable As C1.Win.C1Ribbon.RibbonTab
+    Friend WithEvents RSFormat As C1.Win.C1Ribbon.RibbonSeparator
+    Friend WithEvents RMFormatColors As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RMFormatIcons As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RMFormatBars As C1.Win.C1Ribbon.RibbonMenu
+    Friend WithEvents RBFormatEdit As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RBFormatClear As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents RBFormatApply As C1.Win.C1Ribbon.RibbonButton
+    Friend WithEvents lblWelcome As C1.Win.C1Ribbon.RibbonLabel
+    Friend WithEvents menuHelp_LanguageButtonGroup As C1.Win.C1Ribbon.RibbonToggleGroup
     Friend WithEvents RGGraphPlotArea As C1.Win.C1Ribbon.RibbonGroup
     Friend WithEvents RGGraphLegend As C1.Win.C1Ribbon.RibbonGroup
     Friend WithEvents rbtnSegmentationExplorer As C1.Win.C1Ribbon.RibbonButton

@@ -520,6 +520,19 @@ Namespace C1.Win.C1Ribbon
                                               Next
                                           End Sub
         End Sub
+        ''' <summary>The position of the pressed button among the group's buttons (-1 when none); setting it presses that button alone.</summary>
+        Public Property SelectedItem As Integer
+            Get
+                Return Items.OfType(Of RibbonButton)().ToList().FindIndex(Function(b) b.Pressed)
+            End Get
+            Set(value As Integer)
+                Dim i As Integer = 0
+                For Each b In Items.OfType(Of RibbonButton)()
+                    b.Pressed = (i = value)
+                    i += 1
+                Next
+            End Set
+        End Property
     End Class
 
     Public Class RibbonQat

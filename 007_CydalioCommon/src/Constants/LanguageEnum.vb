@@ -53,6 +53,7 @@ Namespace Constants
         Norwegian = Norwegian_Bokmal
         PortugueseBrazil = Portuguese_Brazil
         PortuguesePortugal = Portuguese_Portugal
+        Portuguese = Portuguese_Portugal
         SpanishSpain = Spanish
     End Enum
 End Namespace
