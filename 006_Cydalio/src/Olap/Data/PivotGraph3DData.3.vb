@@ -26,7 +26,7 @@ Partial Public Class PivotGraph3DData
         Try
             With MyPivotGraph3D
                 Dim data As Chart3DDataSetGrid = _
-                    .Chart.ChartArea.DataSeries.GetDataSet()
+                    .Chart3D.ChartArea.DataSeries.GetDataSet()
                 Dim i, j As Integer
                 Dim series As Integer
                 Dim sinY As Boolean
@@ -54,12 +54,12 @@ Partial Public Class PivotGraph3DData
                     Next
 
                     data = New Chart3DDataSetGrid(0, 0, 1, 1, d)
-                    .Chart.ChartArea.DataSeries.SetDataSet(data)
+                    .Chart3D.ChartArea.DataSeries.SetDataSet(data)
                 End If
 
                 ' Read back from the chart rather than keeping the local set, so the grid sized
                 ' and filled below is the one the chart holds.
-                data = .Chart.ChartArea.DataSeries.GetDataSet()
+                data = .Chart3D.ChartArea.DataSeries.GetDataSet()
 
                 If Not data Is Nothing Then
                     ' Counts include both bounds, so bounds 1 to 4 give 4 columns. Rows follow the

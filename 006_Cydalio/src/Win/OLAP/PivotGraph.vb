@@ -77,6 +77,14 @@ Partial Public MustInherit Class PivotGraph
     '----------------------------------------------------------------
     Public MustOverride Sub PrepareDataLabels(ByVal MyShow As Boolean)
 
+    ''' <summary>
+    ''' The graph itself: it is the chart its callers draw on.
+    ''' </summary>
+    Public ReadOnly Property Chart() As C1.Win.C1Chart.C1Chart
+        Get
+            Return Me
+        End Get
+    End Property
 
 End Class
 End Namespace

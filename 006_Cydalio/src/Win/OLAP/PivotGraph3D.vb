@@ -374,6 +374,15 @@ Namespace Win.OLAP
 #End Region
         
 #Region " Public Properties ... "
+
+        ''' <summary>
+        ''' The graph itself: it is the 3D chart its callers draw on.
+        ''' </summary>
+        Public ReadOnly Property Chart3D() As C1.Win.C1Chart3D.C1Chart3D
+            Get
+                Return Me
+            End Get
+        End Property
         
         ''' <summary>
         ''' Holds whatever object is assigned, including Nothing. No copy or check is made here.
