@@ -200,26 +200,4 @@ Partial Public Class PowerPanels
 
     End Sub
 
-    ''' <summary>
-    ''' Will close all docking panel that have been opened
-    ''' </summary>
-    ''' <remarks></remarks>
-    Friend Sub HideAllDockingContents()
-
-        dckSearch.Hide()
-        ' Only the report server panel is closed. The others are hidden, either with Hide or by
-        ' setting Visible to False.
-        dckReportServer.Close()
-
-        dckCubeObjects.Visible = False
-        dckFilter.Visible = False
-        dckConditional.Visible = False
-        dckSegmentation.Visible = False
-        dckDistribution.Visible = False
-        dckSolution.Visible = False
-        dckProperties.Visible = False
-        dckKPIs.Visible = False
-
-    End Sub
-
 End Class
