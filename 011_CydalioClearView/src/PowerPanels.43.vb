@@ -146,4 +146,20 @@ Partial Public Class PowerPanels
 #End Region
 
 
+    ''' <summary>
+    ''' The visual effect groups can be edited only while the graph's first chart group uses visual
+    ''' effects; the switch itself stays enabled.
+    ''' </summary>
+    Private Sub SetVisualEffectsControls()
+        Dim oGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        Dim IsEnabled As Boolean = oGraph IsNot Nothing AndAlso oGraph.Chart.ChartGroups(0).UseVisualEffects
+
+        RGVisualEffectsColors.Enabled = IsEnabled
+        RGVisualEffectsEdge.Enabled = IsEnabled
+        RGVisualEffectsShadow.Enabled = IsEnabled
+        RGVisualEffectsLight.Enabled = IsEnabled
+        RGVisualEffectsGradient.Enabled = IsEnabled
+        RGVisualEffectsShape.Enabled = IsEnabled
+    End Sub
+
 End Class

@@ -180,4 +180,14 @@ Partial Public Class PowerPanels
 
 #End Region
 
+  ''' <summary>
+  ''' Shows the parameters tab with the active pivot table's parameter menus; MySelect also brings
+  ''' the tab to the front.
+  ''' </summary>
+  Private Sub ShowParametersStrip(ByVal MySelect As Boolean)
+    If Me.PivotTable Is Nothing Then Return
+    InitialiseActivePanelParametersMenus(Me.PivotTable)
+    If MySelect Then RTParameters.Selected = True
+  End Sub
+
 End Class
