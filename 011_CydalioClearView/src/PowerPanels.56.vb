@@ -274,4 +274,11 @@ Partial Public Class PowerPanels
 		End If
 		FlexGridLayoutAreaClear(MyReportSheet, MyPanel, True)
 	End Sub
+	''' <summary>
+	''' The report document that holds the sheet (Nothing without a sheet).
+	''' </summary>
+	Private Function GetOLAPReportSheet(ByVal MyReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet) As Cydalio.Win.OLAP.Source.CVMultiReport
+		If MyReportSheet Is Nothing Then Return Nothing
+		Return MyReportSheet.OwnerDocument
+	End Function
 End Class
