@@ -960,7 +960,7 @@ Namespace C1.Win.C1Ribbon
         Public Event SelectedColorChanged As EventHandler
         Private mColor As Color = Color.Empty
         Protected Overrides Sub OnClick(e As EventArgs)
-            Using dlg As New ColorDialog() With {.Color = mColor}
+            Using dlg As New ColorDialog() With {.Color = If(mColor.IsEmpty, DefaultColor, mColor)}
                 If dlg.ShowDialog() = DialogResult.OK Then SelectedColor = dlg.Color
             End Using
             MyBase.OnClick(e)
@@ -975,6 +975,8 @@ Namespace C1.Win.C1Ribbon
                 RaiseEvent SelectedColorChanged(Me, EventArgs.Empty)
             End Set
         End Property
+        ''' <summary>The colour the picker offers while no colour has been chosen.</summary>
+        Public Property DefaultColor As Color = Color.Empty
         Public Property Color As Color
             Get
                 Return SelectedColor
