@@ -49,7 +49,7 @@ Partial Public Class SolutionSource
             dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
             ' This command passes "MSSQL" to the selection dialog, where the analysis commands
             ' pass "MSOLAP".
-            dialogSelect = New DialogSelectDataSource(dataSourceClient, MdiParentForm.MyDataDirectories, _
+            dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
                "MSSQL", ColorSchema, Me)
             Try
                With dialogSelect
@@ -145,7 +145,7 @@ Partial Public Class SolutionSource
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
             dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
-            dialogSelect = New DialogSelectDataSource(dataSourceClient, MdiParentForm.MyDataDirectories, _
+            dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
                "MSOLAP", ColorSchema, Me)
             Try
                With dialogSelect
@@ -189,7 +189,7 @@ Partial Public Class SolutionSource
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
             dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
-            dialogSelect = New DialogSelectDataSource(dataSourceClient, MdiParentForm.MyDataDirectories, _
+            dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
               "MSOLAP", ColorSchema, Me)
             Try
                With dialogSelect
@@ -230,13 +230,13 @@ Partial Public Class SolutionSource
       If Not items.Tag.GetType Is GetType(SolutionFile) Then Exit Sub
 
       ' A file that is already open is skipped, so it never gets a second window.
-      If Not CType(MdiParentForm, ISolutionClientObjects).IsSolutionFileOpened(CType(items.Tag, SolutionFile)) Then
+      If Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(items.Tag, SolutionFile)) Then
          ' Content that is not ReportSheetTypes throws here. Nothing content passes the cast
          ' and is caught on the next line.
          sheetTypes = CType(CType(items.Tag, SolutionFile).Content, ReportSheetTypes)
          If Not sheetTypes Is Nothing Then
             ' The MDI parent form acts as the panel for the new window.
-            panel = CType(MdiParentForm, IPowerPanel)
+            panel = CType(Me.Caller, IPowerPanel)
             window = New PowerWindow(panel, sheetTypes)
             window.Text = CType(items.Tag, SolutionFile).Name
             window.Show()

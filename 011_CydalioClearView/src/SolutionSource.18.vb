@@ -18,7 +18,7 @@ Partial Public Class SolutionSource
         Dim MyCube As Cube
         Dim PowerPanel As IPowerPanel
         Dim MySegmentation As BIAnalysis.Segmentation.SAData
-        PowerPanel = ActivePowerPanel
+        PowerPanel = Me.Caller
         If PowerPanel Is Nothing Then
             Return
         End If
@@ -124,7 +124,7 @@ Partial Public Class SolutionSource
         Dim MyCube As Cube
         Dim PowerPanel As IPowerPanel
         Dim DesignPanel As IPowerPanel
-        PowerPanel = ActivePowerPanel
+        PowerPanel = Me.Caller
         If PowerPanel Is Nothing Then
             Return
         End If
@@ -139,7 +139,7 @@ Partial Public Class SolutionSource
             Return
         End If
         MyRankAnalysis = Nothing
-        DesignPanel = DefaultPanel
+        DesignPanel = Me.Caller
         Using MyDialog As New Win.Design.DialogDesignRankAnalysis(DesignPanel, MyDataSource)
             MyDialog.Initialize()
             MyDialog.ShowDialog(Me)
@@ -167,7 +167,7 @@ Partial Public Class SolutionSource
         Dim PowerPanel As IPowerPanel
         Dim Parser As OlapParser.ParserBuilder
         Dim MyCube As Cube
-        PowerPanel = ActivePowerPanel
+        PowerPanel = Me.Caller
         If PowerPanel Is Nothing Then
             Return
         End If
@@ -202,7 +202,7 @@ Partial Public Class SolutionSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
-        CType(DefaultPanel, IExecuteDocuments).Execute(MySheets, True)
+        CType(Me.Caller, IExecuteDocuments).Execute(MySheets, True)
 
     End Sub
 
@@ -218,7 +218,7 @@ Partial Public Class SolutionSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
-        CType(DefaultPanel, IExecuteDocuments).Execute(MySheets, True)
+        CType(Me.Caller, IExecuteDocuments).Execute(MySheets, True)
     End Sub
 
     ''' <summary>
@@ -226,7 +226,7 @@ Partial Public Class SolutionSource
     ''' caller holds.
     ''' </summary>
     Friend Sub Execute(ByRef MySolutionFile As Solutions.SolutionFile)
-        DefaultPanel.Execute(MySolutionFile)
+        Me.Caller.Execute(MySolutionFile)
     End Sub
 
 End Class
