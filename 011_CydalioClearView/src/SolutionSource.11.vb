@@ -55,8 +55,8 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
-                     myDataSource = CType(.SelectedItem, DataSource)
+                  If .DialogOk AndAlso Not .DataSource Is Nothing Then
+                     myDataSource = CType(.DataSource, DataSource)
                   End If
                End With
 
@@ -151,8 +151,8 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
-                     dataSource = CType(.SelectedItem, DataSource)
+                  If .DialogOk AndAlso Not .DataSource Is Nothing Then
+                     dataSource = CType(.DataSource, DataSource)
                   End If
                End With
 
@@ -195,8 +195,8 @@ Partial Public Class SolutionSource
                With dialogSelect
                   .Font = Me.Font
                   .ShowDialog(Me)
-                  If .DialogOk AndAlso Not .SelectedItem Is Nothing Then
-                     dataSource = CType(.SelectedItem, DataSource)
+                  If .DialogOk AndAlso Not .DataSource Is Nothing Then
+                     dataSource = CType(.DataSource, DataSource)
                   End If
                End With
 

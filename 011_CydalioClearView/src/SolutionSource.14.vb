@@ -301,8 +301,8 @@ Partial Public Class SolutionSource
 
             ' A data source is taken only when the dialog reports a confirmed selection. Otherwise
             ' DataSource stays Nothing and the function returns Nothing.
-            If DialogueSelectDataSource.IsSelected AndAlso DialogueSelectDataSource.SelectedDataSource IsNot Nothing Then
-                DataSource = CType(DialogueSelectDataSource.SelectedDataSource, Cydalio.Solutions.DataSource)
+            If DialogueSelectDataSource.DialogOk AndAlso DialogueSelectDataSource.DataSource IsNot Nothing Then
+                DataSource = CType(DialogueSelectDataSource.DataSource, Cydalio.Solutions.DataSource)
             End If
         Finally
             If DialogueSelectDataSource IsNot Nothing Then

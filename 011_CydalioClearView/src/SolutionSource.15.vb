@@ -68,7 +68,7 @@ Partial Public Class SolutionSource
 
             ' Selected and DataSource are read inside the Using block, before the dialog is
             ' disposed.
-            If dialog.Selected AndAlso Not dialog.DataSource Is Nothing Then
+            If dialog.DialogOk AndAlso Not dialog.DataSource Is Nothing Then
                 solutionDS = CType(dialog.DataSource, Cydalio.Solutions.DataSource)
             End If
         End Using
@@ -161,7 +161,7 @@ Partial Public Class SolutionSource
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 
-            If dialog.Selected AndAlso Not dialog.DataSource Is Nothing Then
+            If dialog.DialogOk AndAlso Not dialog.DataSource Is Nothing Then
                 solutionDS = CType(dialog.DataSource, Cydalio.Solutions.DataSource)
             End If
         End Using

@@ -69,7 +69,7 @@ Partial Public Class SolutionSource
             Try
                 MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
                 MyDialogSelectAllDataSource.ShowDialog(Me)
-                If MyDialogSelectAllDataSource.IsOK AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
+                If MyDialogSelectAllDataSource.DialogOk AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectAllDataSource.DataSource
                 End If
             Finally
@@ -90,8 +90,8 @@ Partial Public Class SolutionSource
             Try
                 MyDialogSelectSolution.InitPanels(Me.DataSourceClient)
                 MyDialogSelectSolution.ShowDialog(Me)
-                If MyDialogSelectSolution.IsOK AndAlso Not MyDialogSelectSolution.Item Is Nothing Then
-                    MyDataSource = MyDialogSelectSolution.Item
+                If MyDialogSelectSolution.DialogOk AndAlso Not MyDialogSelectSolution.DataSource Is Nothing Then
+                    MyDataSource = MyDialogSelectSolution.DataSource
                 End If
             Finally
                 If Not MyDialogSelectSolution Is Nothing Then
@@ -278,7 +278,7 @@ Partial Public Class SolutionSource
             Try
                 MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
                 MyDialogSelectAllDataSource.ShowDialog(Me)
-                If MyDialogSelectAllDataSource.IsOK AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
+                If MyDialogSelectAllDataSource.DialogOk AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectAllDataSource.DataSource
                 End If
             Finally
@@ -297,8 +297,8 @@ Partial Public Class SolutionSource
             Try
                 MyDialogSelectSolution.InitPanels(Me.DataSourceClient)
                 MyDialogSelectSolution.ShowDialog(Me)
-                If MyDialogSelectSolution.IsOK AndAlso Not MyDialogSelectSolution.Item Is Nothing Then
-                    MyDataSource = MyDialogSelectSolution.Item
+                If MyDialogSelectSolution.DialogOk AndAlso Not MyDialogSelectSolution.DataSource Is Nothing Then
+                    MyDataSource = MyDialogSelectSolution.DataSource
                 End If
             Finally
                 If Not MyDialogSelectSolution Is Nothing Then

@@ -88,8 +88,8 @@ Partial Public Class SolutionSource
             Using MyDialog As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
-                If MyDialog.IsAccepted AndAlso MyDialog.Result IsNot Nothing Then
-                    MyDataSource = CType(MyDialog.Result, DataSource)
+                If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
+                    MyDataSource = CType(MyDialog.DataSource, DataSource)
                 End If
             End Using
         Else
@@ -103,8 +103,8 @@ Partial Public Class SolutionSource
             Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
-                If MyDialog.DialogOk AndAlso MyDialog.Result IsNot Nothing Then
-                    MyDataSource = CType(MyDialog.Result, DataSource)
+                If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
+                    MyDataSource = CType(MyDialog.DataSource, DataSource)
                 End If
             End Using
         End If

@@ -65,7 +65,7 @@ Partial Public Class SolutionSource
             selectDataSource.Open(PeldaRio)
             selectDataSource.ShowDialog(Me)
 
-            If selectDataSource.IsConfirmed AndAlso selectDataSource.DataSource IsNot Nothing Then
+            If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then
                 selectedSource = selectDataSource.DataSource
             End If
 
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
                     selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
 
-                    If selectDataSource.IsConfirmed AndAlso selectDataSource.DataSource IsNot Nothing Then
+                    If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then
                         newDataSource = selectDataSource.DataSource
                     End If
 
@@ -234,7 +234,7 @@ Partial Public Class SolutionSource
                     selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
 
-                    If selectDataSource.IsConfirmed AndAlso selectDataSource.DataSource IsNot Nothing Then
+                    If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then
                         newDataSource = selectDataSource.DataSource
                     End If
 
