@@ -78,7 +78,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
             Case MenuItem.Tag.GetType Is GetType(SolutionFolder)
                 Folder = CType(MenuItem.Tag, SolutionFolder)
 
-                DataSourceClient = CType(Folder.DataSourceClient, Cydalio.Solutions.DataSourceClient)
+                DataSourceClient = CType(Folder.Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient)
 
                 ' The folder's DataSourceClient is handed to the dialog, and "MSOLAP" restricts
                 ' the choice to the OLAP provider.
@@ -147,7 +147,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
             Case MenuItem.Tag.GetType Is GetType(SolutionFolder)
                 Folder = CType(MenuItem.Tag, SolutionFolder)
 
-                DataSourceClient = CType(Folder.DataSourceClient, Cydalio.Solutions.DataSourceClient)
+                DataSourceClient = CType(Folder.Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient)
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
@@ -208,7 +208,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 ' Same selection flow as the OLAP query and DAX handlers, restricted to "MSOLAP"
                 ' sources.
-                DataSourceClient = CType(Folder.DataSourceClient, DataSourceClient)
+                DataSourceClient = CType(Folder.Solution.DataSourceClient, DataSourceClient)
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try

@@ -46,7 +46,7 @@ Partial Public Class SolutionSource
          ' neither case and leaves the source as Nothing.
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
+            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
             ' This command passes "MSSQL" to the selection dialog, where the analysis commands
             ' pass "MSOLAP".
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
@@ -144,7 +144,7 @@ Partial Public Class SolutionSource
       Select Case True
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
+            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
                "MSOLAP", ColorSchema, Me)
             Try
@@ -188,7 +188,7 @@ Partial Public Class SolutionSource
       Select Case True
          Case items.Tag.GetType Is GetType(SolutionFolder)
             solutionFolder = CType(items.Tag, SolutionFolder)
-            dataSourceClient = CType(solutionFolder.Client, DataSourceClient)
+            dataSourceClient = CType(solutionFolder.Solution.DataSourceClient, DataSourceClient)
             dialogSelect = New DialogSelectDataSource(dataSourceClient, Me.Caller.ImageList16, _
               "MSOLAP", ColorSchema, Me)
             Try

@@ -71,7 +71,7 @@ Partial Public Class SolutionSource
                             DataSources.Add(DataObject)
                             ' Tree nodes are found by upper-cased name. If no node matches, the
                             ' collection is updated but no solution is re-pointed.
-                            RootNode = CType(GetNode(DataObject.Name.ToUpper), TreeNode)
+                            RootNode = CType(GetNode(DataObject.DisplayName.ToUpper), TreeNode)
                             If RootNode IsNot Nothing Then
                                 RootNode.Collapse()
                                 EditDataSource(RootNode.Nodes, DataObject)
@@ -91,7 +91,7 @@ Partial Public Class SolutionSource
                         If DataSources Is Nothing = False Then
                             DataSources.Remove(DataObject.Key)
                             DataSources.Add(DataObject)
-                            SQLNode = CType(GetNode(DataObject.Name.ToUpper), TreeNode)
+                            SQLNode = CType(GetNode(DataObject.DisplayName.ToUpper), TreeNode)
                             If SQLNode IsNot Nothing Then
                                 SQLNode.Collapse()
                                 EditDataSource(SQLNode.Nodes, DataObject)

@@ -164,7 +164,7 @@ Partial Public Class SolutionSource
 
                         ' The pivot designer opens only when the data source's parent is a cube
                         ' with at least one member.
-                        OlapCube = CType(DataSourceObject.Parent, Cydalio.Connectors.Olap.Cube)
+                        OlapCube = CType(DataSourceObject.Cube, Cydalio.Connectors.Olap.Cube)
 
                         If OlapCube Is Nothing Then
                             Exit Sub
@@ -318,7 +318,7 @@ Partial Public Class SolutionSource
         '-Set the datasource to root cube
         '-If datasource is set to root cube then check the cubes
         '</summary>
-        OlapCube = CType(DataSource.Parent, Cydalio.Connectors.Olap.Cube)
+        OlapCube = CType(DataSource.Cube, Cydalio.Connectors.Olap.Cube)
 
         If OlapCube Is Nothing Then
             Return Nothing

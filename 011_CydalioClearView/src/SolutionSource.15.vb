@@ -58,11 +58,11 @@ Partial Public Class SolutionSource
 
         If solution Is Nothing Then Return Nothing
 
-        If solution.DataSource Is Nothing Then Return Nothing
+        If solution.DataSourceClient Is Nothing Then Return Nothing
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSourceClient, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 
@@ -153,11 +153,11 @@ Partial Public Class SolutionSource
 
         If solution Is Nothing Then Return Nothing
 
-        If solution.DataSource Is Nothing Then Return Nothing
+        If solution.DataSourceClient Is Nothing Then Return Nothing
 
         solutionDS = Nothing
 
-        Using dialog As New DialogSelectDataSource(CType(solution.DataSource, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
+        Using dialog As New DialogSelectDataSource(CType(solution.DataSourceClient, DataSourceClient), Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
             dialog.License = Me.License
             dialog.ShowDialog(Me)
 

@@ -56,7 +56,7 @@ Partial Public Class SolutionSource
         Dim MySheets As New ReportSheetTypes
         ' MyDataSource.Connection must not be Nothing here, because the sheet keeps its
         ' connection string.
-        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
+        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         ' Each run builds one sheet holding one group holding one panel, with fixed names.
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.Segmentation, MySegmentation, "PowerPanel 1", QueryUsageMode.Normal)
@@ -152,7 +152,7 @@ Partial Public Class SolutionSource
         End If
         MyRankAnalysis.DataSource = MyDataSource
         Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
+        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankAnalysis, MyRankAnalysis, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)
@@ -196,7 +196,7 @@ Partial Public Class SolutionSource
         End If
         Parser.DataSource = MyDataSource
         Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
+        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, Parser, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)
@@ -212,7 +212,7 @@ Partial Public Class SolutionSource
     ''' </summary>
     Private Sub ExecuteAsOlapQuery(ByVal MyDataSource As DataSource)
         Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.Connection.ConnectionString)
+        Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, MyDataSource, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)

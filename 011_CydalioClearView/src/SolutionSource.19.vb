@@ -80,7 +80,7 @@ Partial Public Class SolutionSource
                                     CheckItem = ViewNode.Tag.GetType Is GetType(Solution)
                                     If CheckItem Then
                                         'Check if solution is the one
-                                        FoundObject = CType(ViewNode.Tag, Solution).Name = MySolution.Name
+                                        FoundObject = CType(ViewNode.Tag, Solution).DisplayName = MySolution.DisplayName
                                         If FoundObject Then
                                             Return ViewNode
                                         End If
@@ -89,7 +89,7 @@ Partial Public Class SolutionSource
                             Next ViewNode
                         End If
                     ElseIf myNode.Tag.GetType Is GetType(Solution) Then
-                        FoundObject = CType(myNode.Tag, Solution).Name = MySolution.Name
+                        FoundObject = CType(myNode.Tag, Solution).DisplayName = MySolution.DisplayName
                         If FoundObject Then
                             Return myNode
                         End If

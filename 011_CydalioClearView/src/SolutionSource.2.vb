@@ -345,7 +345,7 @@ Partial Public Class SolutionSource
                 ' A folder without a parent is treated as the root. It cannot be deleted, and cut,
                 ' copy and rename stay disabled from above. Any other folder gets delete (enabled
                 ' by default) plus cut, copy and rename.
-                If oSolutionFolder.ParentFolder Is Nothing Then
+                If oSolutionFolder.Parent Is Nothing Then
                     mnuFolderDelete.Enabled = False
                 Else
                     mnuFolderCut.Enabled = True

@@ -58,7 +58,7 @@ Partial Public Class SolutionSource
 
                         If MyFolder.IsComponentFolder Then
 
-                            MyChildParentNode = New TreeNode(MyFolder.Name)
+                            MyChildParentNode = New TreeNode(MyFolder.DisplayName)
                             MyChildParentNode.SelectedImageIndex = 9
                             MyChildParentNode.ImageIndex = 9
                             MyChildParentNode.Tag = MyFolder
@@ -154,14 +154,14 @@ Partial Public Class SolutionSource
         End If
 
         ' A folder with no parent folder is never added by this method.
-        If MySolutionFolder.ParentFolder Is Nothing Then
+        If MySolutionFolder.Parent Is Nothing Then
             Return
         End If
 
         ' The field is cleared first so a node left from an earlier search is never taken as
         ' this search's result.
         mvarFindNode = Nothing
-        FindTreeNode(MySolutionFolder.ParentFolder, Me.Nodes)
+        FindTreeNode(MySolutionFolder.Parent, Me.Nodes)
 
         If Not mvarFindNode Is Nothing Then
 
@@ -186,7 +186,7 @@ Partial Public Class SolutionSource
 
             If Not sourceFound Then
 
-                MyNode = New TreeNode(MySolutionFolder.Name)
+                MyNode = New TreeNode(MySolutionFolder.DisplayName)
                 MyNode.SelectedImageIndex = 9
                 MyNode.ImageIndex = 9
                 MyNode.Tag = MySolutionFolder

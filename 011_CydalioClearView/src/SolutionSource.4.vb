@@ -34,8 +34,8 @@ Partial Public Class SolutionSource
 
                     Case MySource.GetType Is GetType(SolutionFolder)
                         If MyNode.Tag.GetType Is GetType(Solution) Then
-                            Dim MySolutionPath As String = CType(MyNode.Tag, Solution).FullPath
-                            Dim MyFolder As String = CType(MySource, SolutionFolder).FullPath
+                            Dim MySolutionPath As String = CType(MyNode.Tag, Solution).DisplayLocation
+                            Dim MyFolder As String = CType(MySource, SolutionFolder).DisplayLocation
 
                             ' Case is ignored. A solution whose path starts the folder path is
                             ' opened so its children can be searched.
@@ -45,8 +45,8 @@ Partial Public Class SolutionSource
                                 End If
                             End If
                         ElseIf MyNode.Tag.GetType Is GetType(SolutionFolder) Then
-                            Dim MySolutionFolder As String = CType(MyNode.Tag, SolutionFolder).FullPath
-                            Dim MyFolder As String = CType(MySource, SolutionFolder).FullPath
+                            Dim MySolutionFolder As String = CType(MyNode.Tag, SolutionFolder).DisplayLocation
+                            Dim MyFolder As String = CType(MySource, SolutionFolder).DisplayLocation
 
                             If MyFolder.ToLower.Equals(MySolutionFolder.ToLower) Then
                                 If Not MyNode.IsExpanded Then
@@ -109,7 +109,7 @@ Partial Public Class SolutionSource
             If MyNode.Tag IsNot Nothing Then
                 Select Case True
                     Case MyNode.Tag.GetType Is GetType(Solution)
-                        Dim MySolutionPath As String = CType(MyNode.Tag, Solution).FullPath
+                        Dim MySolutionPath As String = CType(MyNode.Tag, Solution).DisplayLocation
 
                         If MySource.ToLower.StartsWith(MySolutionPath.ToLower) Then
                             If Not MyNode.IsExpanded Then
@@ -117,7 +117,7 @@ Partial Public Class SolutionSource
                             End If
                         End If
                     Case MyNode.Tag.GetType Is GetType(SolutionFolder)
-                        Dim MyFolder As String = CType(MyNode.Tag, SolutionFolder).FullPath
+                        Dim MyFolder As String = CType(MyNode.Tag, SolutionFolder).DisplayLocation
 
                         If MySource.ToLower.StartsWith(MyFolder.ToLower) Then
                             If Not MyNode.IsExpanded Then

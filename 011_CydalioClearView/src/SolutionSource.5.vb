@@ -27,7 +27,7 @@ Partial Public Class SolutionSource
 
                 If Not lobjClient.DataSources Is Nothing AndAlso lobjClient.DataSources.Count > 0 Then
                     For Each lobjDS In lobjClient.DataSources
-                        lvntDS = mvarSelectedNode.Nodes.Add(lobjDS.Name)
+                        lvntDS = mvarSelectedNode.Nodes.Add(lobjDS.DisplayName)
                         lvntDS.SelectedImageIndex = 6
                         lvntDS.ImageIndex = 6
                         lvntDS.Tag = lobjDS
@@ -51,7 +51,7 @@ Partial Public Class SolutionSource
 
                             If Not lobjNodeClient.DataSources Is Nothing AndAlso lobjNodeClient.DataSources.Count > 0 Then
                                 For Each lobjClientDS In lobjNodeClient.DataSources
-                                    lvntClientDS = lvntClientNode.Nodes.Add(lobjClientDS.Name)
+                                    lvntClientDS = lvntClientNode.Nodes.Add(lobjClientDS.DisplayName)
                                     lvntClientDS.SelectedImageIndex = 6
                                     lvntClientDS.ImageIndex = 6
                                     lvntClientDS.Tag = lobjClientDS
@@ -143,12 +143,12 @@ Partial Public Class SolutionSource
 
                 ' A data source with no parent client cannot be renamed, so the edit is cancelled
                 ' without reopening the editor.
-                If lobjDS.Parent Is Nothing Then
+                If lobjDS.DataSourceClient Is Nothing Then
                     e.CancelEdit = True
                     Exit Sub
                 End If
 
-                lblnIsAllowed = CType(lobjDS.Parent, Cydalio.Solutions.DataSourceClient).RenameDatasource(e.Label, lobjDS, lllngAppError)
+                lblnIsAllowed = CType(lobjDS.DataSourceClient, Cydalio.Solutions.DataSourceClient).RenameDatasource(e.Label, lobjDS, lllngAppError)
 
                 If Not lblnIsAllowed Then
                     e.CancelEdit = True

@@ -87,7 +87,7 @@ Partial Public Class SolutionSource
 
                 If blnhit = True Then Exit Sub
 
-                objnod = New Windows.Forms.TreeNode(objnew.Name)
+                objnod = New Windows.Forms.TreeNode(objnew.DisplayName)
 
                 objnod.ImageIndex = 9
 

@@ -117,7 +117,7 @@ Partial Public Class SolutionSource
 
                 datasource = CType(mnuItem.Tag, DataSource)
 
-                tmpMsg = "'" & datasource.Name & "'"
+                tmpMsg = "'" & datasource.DisplayName & "'"
                 tmpMsg = tmpMsg & " will be deleted permanently."
 
                 ' Button2 (No) is the default, so pressing Enter cancels the delete.
@@ -163,7 +163,7 @@ Partial Public Class SolutionSource
 
             Case mnuItem.Tag.GetType() Is GetType(Solution)
 
-                solutionMsg = "'" & CType(mnuItem.Tag, Solution).Name & "'"
+                solutionMsg = "'" & CType(mnuItem.Tag, Solution).DisplayName & "'"
                 solutionMsg = solutionMsg & " will be removed."
 
                 If MessageBox.Show(solutionMsg, _
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
                 ' A folder with no Parent is never deleted, and no prompt is shown for it.
                 If Not solutionFolder.Parent Is Nothing Then
 
-                    ms = "'" & solutionFolder.Name & "'"
+                    ms = "'" & solutionFolder.DisplayName & "'"
                     ms = ms & " will be deleted permanently."
 
                     If MessageBox.Show(ms, _
