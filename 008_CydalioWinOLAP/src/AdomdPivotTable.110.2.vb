@@ -395,8 +395,8 @@ Partial Public Class AdomdPivotTable
                         AddHandler RemoveCellNotePopupMenuItem.Click, AddressOf OnRemoveCellNote
                         ' The icons are chosen by position in ImageList. Reordering the list
                         ' changes them, and a list with fewer than 30 images throws here.
-                        EditCellNotePopupMenuItem.Image = Me.ImageList.Images(29)
-                        RemoveCellNotePopupMenuItem.Image = Me.ImageList.Images(7)
+                        EditCellNotePopupMenuItem.Image = Me.ImageList16.Images(29)
+                        RemoveCellNotePopupMenuItem.Image = Me.ImageList16.Images(7)
 
                         Call PopupMenu.Items.Add(New ToolStripSeparator)
                         Call PopupMenu.Items.Add(EditCellNotePopupMenuItem)
@@ -416,7 +416,7 @@ Partial Public Class AdomdPivotTable
 
                         AddCellNotePopupMenuItem.Tag = CellNote
                         AddHandler AddCellNotePopupMenuItem.Click, AddressOf OnAddCellNote
-                        AddCellNotePopupMenuItem.Image = Me.ImageList.Images(29)
+                        AddCellNotePopupMenuItem.Image = Me.ImageList16.Images(29)
 
                         Call PopupMenu.Items.Add(New ToolStripSeparator)
                         Call PopupMenu.Items.Add(AddCellNotePopupMenuItem)

@@ -35,7 +35,7 @@ Private Sub SetSmartDisplay(ByVal MyRow As Integer, ByVal MyCol As Integer, ByVa
                 Me.SetData(MyRow, MyCol, " " & CType(MyData, StaticHierarchy).CP)
                 Me.SetUserData(MyRow, MyCol, MyData)
                 Me.SetCellStyle(MyRow, MyCol, Me.Styles("FixedRowHeaderStyle"))
-                Me.SetCellImage(MyRow, MyCol, Me.ImageList.Images(57))
+                Me.SetCellImage(MyRow, MyCol, Me.ImageList16.Images(57))
                 Exit Sub
             Case MyData.GetType Is GetType(StaticMember)
                 MyMember = CType(MyData, StaticMember)
@@ -55,7 +55,7 @@ Private Sub SetSmartDisplay(ByVal MyRow As Integer, ByVal MyCol As Integer, ByVa
                 End If
                 ' Members whose UN starts with "[Measures]" get the measure icon.
                 If Not String.IsNullOrEmpty(MyMember.UN) AndAlso MyMember.UN.StartsWith("[Measures]") Then
-                    Me.SetCellImage(MyRow, MyCol, Me.ImageList.Images(77))
+                    Me.SetCellImage(MyRow, MyCol, Me.ImageList16.Images(77))
                 End If
                 Exit Sub
             Case MyData.GetType Is GetType(StaticCell)

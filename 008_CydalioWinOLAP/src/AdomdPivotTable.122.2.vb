@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
             Case PivotAxisIndex.Rows
                 AxisMembers = CType(Me.Query.Rows.Members(MyHierarchy.UniqueName), ParserObjects)
         End Select
-        Using Dialog As New Source.DialogDesignHierarchy(Me, MyHierarchy, Me.PivotData, Me.ImageList, Me.ColorSchema, Me)
+        Using Dialog As New Source.DialogDesignHierarchy(Me, MyHierarchy, Me.PivotData, Me.ImageList16, Me.ColorSchema, Me)
             If MyHierarchy.IsParentChildHierarchy Then
                 Dialog.LoadParentChildMembers(AxisMembers)
             Else

@@ -53,7 +53,7 @@ Partial Public Class AdomdPivotTable
         FunctionForm = New Source.FormFunctions(Me.Cube, Me.ColorSchema, Nothing, String.Empty, "", "")
 
         Using FunctionForm
-            FunctionForm.ImageList = Me.ImageList
+            FunctionForm.ImageList = Me.ImageList16
             FunctionForm.ShowDialog(Me)
 
             ' The result must be read inside the Using block, before the form is disposed.
@@ -156,7 +156,7 @@ Partial Public Class AdomdPivotTable
 
                     objCalculatedSet = Nothing
 
-                    FunctionForm = New Source.FormCalculatedSet(Me, objHierarchy, Me.ImageList, Me.ColorSchema, Me)
+                    FunctionForm = New Source.FormCalculatedSet(Me, objHierarchy, Me.ImageList16, Me.ColorSchema, Me)
 
                     Using FunctionForm
                         ' Passing Nothing puts the form in create mode. The new set is taken
@@ -218,7 +218,7 @@ Partial Public Class AdomdPivotTable
                         Exit Sub
                     End If
 
-                    FormCalculatedSet = New Source.FormCalculatedSet(Me, objCalculatedSetP, Me.ImageList, Me.ColorSchema, Me)
+                    FormCalculatedSet = New Source.FormCalculatedSet(Me, objCalculatedSetP, Me.ImageList16, Me.ColorSchema, Me)
 
                     Using FormCalculatedSet
                         ' No result is read back from the dialog. The rebuild relies on the

@@ -66,7 +66,7 @@ Partial Public Class AdomdPivotTable
 
         'Find
         menuItem = New ToolStripMenuItem("" & "...")
-        menuItem.Image = Me.ImageList.Images(8)
+        menuItem.Image = Me.ImageList16.Images(8)
         menuItem.Tag = fParentHierarchy
         AddHandler menuItem.Click, New EventHandler(AddressOf Me.OnMenuFind)
         If Me.PopupMenu.Items.Count > 0 Then
@@ -235,7 +235,7 @@ Partial Public Class AdomdPivotTable
         If fParentLevel.LevelProperties IsNot Nothing AndAlso fParentLevel.LevelProperties.Count > 0 Then
             Me.PopupMenu.Items.Add(New ToolStripSeparator)
             menuItem = New ToolStripMenuItem("")
-            menuItem.Image = Me.ImageList.Images(18)
+            menuItem.Image = Me.ImageList16.Images(18)
 
             oItem = New ToolStripMenuItem("" & "...")
             oItem.Tag = MyMember

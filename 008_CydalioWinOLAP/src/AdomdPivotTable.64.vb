@@ -43,7 +43,7 @@ Partial Public Class AdomdPivotTable
                                 SetExpandedMember(R, R1stLevel.Index, PivotAxisIndex.Rows, MyMember, R1stLevel.Depth, TempCS)
                                 SetData(R, R1stLevel.Index, MyMember.Caption)
                                 SetCellStyle(R, R1stLevel.Index, TempCSParent)
-                                SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 ' Only drilled-down rows are resized here. Collapsed and leaf
                                 ' rows keep their current height.
                                 AutoSizeRow(R)
@@ -54,14 +54,14 @@ Partial Public Class AdomdPivotTable
                                 Continue For
                             ElseIf MyMember.ChildCount > 0 Then
                                 SetData(R, R1stLevel.Index, MyMember.Caption)
-                                SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 If myWithmembersDefined Then
                                     ' An entry in ExpandedMembers replaces the collapsed icon
                                     ' (97) with icon 84. The caption is written again with the
                                     ' same text.
                                     If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
                                         SetData(R, R1stLevel.Index, MyMember.Caption)
-                                        SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(84))
+                                        SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(84))
                                     End If
                                 End If
                             Else
@@ -73,24 +73,24 @@ Partial Public Class AdomdPivotTable
                                 SetCellStyle(R, R1stLevel.Index, TempCSParent)
                                 If Not R1stLevel.Level.IsParentChild Then
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 Else
                                     ' StrDup repeats only the first character of its string
                                     ' argument, so the indent is Depth single spaces. For
                                     ' example, Depth 3 gives "   " before the caption, not six
                                     ' spaces.
                                     SetData(R, R1stLevel.Index, StrDup(R1stLevel.Depth, "  ") & MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 End If
                                 AutoSizeRow(R)
                                 Continue For
                             ElseIf MyMember.ChildCount > 0 Then
                                 If R1stLevel.Level.IsParentChild Then
                                     SetData(R, R1stLevel.Index, StrDup(R1stLevel.Depth, "  ") & MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 Else
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 End If
                                 If myWithmembersDefined Then
                                     If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
@@ -98,7 +98,7 @@ Partial Public Class AdomdPivotTable
                                         ' so a parent-child member listed in ExpandedMembers
                                         ' is shown unindented here.
                                         SetData(R, R1stLevel.Index, MyMember.Caption)
-                                        SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(84))
+                                        SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(84))
                                     End If
                                 End If
                             Else
@@ -132,10 +132,10 @@ Partial Public Class AdomdPivotTable
                         ' marked with icon 77. If the measure is also in ExpandedMembers, it
                         ' gets icon 78 instead.
                         If MyMember.LevelName.Equals("[Measures].[MeasuresLevel]") AndAlso GetData(R, R1stLevel.Index) Is Nothing Then
-                            SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(77))
+                            SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(77))
                             If myWithmembersDefined Then
                                 If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(78))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(78))
                                 End If
                             End If
                         End If
@@ -170,16 +170,16 @@ Partial Public Class AdomdPivotTable
                                 SetExpandedMember(R, R1stLevel.Index, PivotAxisIndex.Rows, MyMember, R1stLevel.Depth, TempCS)
                                 SetData(R, R1stLevel.Index, MyMember.Caption)
                                 SetCellStyle(R, R1stLevel.Index, TempCSParent)
-                                SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 AutoSizeRow(R)
                                 Continue For
                             ElseIf MyMember.ChildCount > 0 Then
                                 SetData(R, R1stLevel.Index, MyMember.Caption)
-                                SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 If myWithmembersDefined Then
                                     If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
                                         SetData(R, R1stLevel.Index, MyMember.Caption)
-                                        SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(84))
+                                        SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(84))
                                     End If
                                 End If
                             Else
@@ -191,25 +191,25 @@ Partial Public Class AdomdPivotTable
                                 SetCellStyle(R, R1stLevel.Index, TempCSParent)
                                 If Not R1stLevel.Level.IsParentChild Then
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 Else
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(98))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(98))
                                 End If
                                 AutoSizeRow(R)
                                 Continue For
                             ElseIf MyMember.ChildCount > 0 Then
                                 If R1stLevel.Level.IsParentChild Then
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 Else
                                     SetData(R, R1stLevel.Index, MyMember.Caption)
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(97))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(97))
                                 End If
                                 If myWithmembersDefined Then
                                     If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
                                         SetData(R, R1stLevel.Index, MyMember.Caption)
-                                        SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(84))
+                                        SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(84))
                                     End If
                                 End If
                             Else
@@ -238,10 +238,10 @@ Partial Public Class AdomdPivotTable
                         End If
 
                         If MyMember.LevelName.Equals("[Measures].[MeasuresLevel]") AndAlso GetData(R, R1stLevel.Index) Is Nothing Then
-                            SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(77))
+                            SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(77))
                             If myWithmembersDefined Then
                                 If Not Me.PivotData.ExpandedMembers(MyMember.UniqueName) Is Nothing Then
-                                    SetCellImage(R, R1stLevel.Index, Me.TreeImageList.Images(78))
+                                    SetCellImage(R, R1stLevel.Index, Me.ImageList16.Images(78))
                                 End If
                             End If
                         End If

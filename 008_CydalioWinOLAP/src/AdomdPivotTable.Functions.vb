@@ -51,50 +51,50 @@ Partial Public Class AdomdPivotTable
                                 ' rule can pick a different image when the style changes. The
                                 ' result is used as a position in IconImageList.Images and must
                                 ' fall inside that list.
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 ' Set only on a match; any later matching rule in the list
                                 ' overwrites it.
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
@@ -115,50 +115,50 @@ Partial Public Class AdomdPivotTable
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * MaxValue * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             ' Number rules ignore MaxValue and compare the raw Value, just as in
                             ' percentage mode.
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value > objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Value <= objIconSetRule.Value2 * MaxValue * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value >= objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Value < objIconSetRule.Value2 * MaxValue * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value >= objIconSetRule.Value1 * MaxValue * 0.01 AndAlso MyCell.Value <= objIconSetRule.Value2 * MaxValue * 0.01 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.Index, MyCell.IconSet.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
@@ -181,48 +181,48 @@ Partial Public Class AdomdPivotTable
                             If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
                                 ' The icon set index is passed first and the cell index second.
                                 ' This is the reverse of the order used when no axis is given.
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage > objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage < objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Percentage >= objIconSetRule.Value1 * 0.01 AndAlso MyCell.Percentage <= objIconSetRule.Value2 * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
@@ -241,48 +241,48 @@ Partial Public Class AdomdPivotTable
                     If objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value > objIconSetRule.Value1 * MaxAxisValue * 0.01 AndAlso MyCell.Value < objIconSetRule.Value2 * MaxAxisValue * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThan AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value > objIconSetRule.Value1 * MaxAxisValue * 0.01 AndAlso MyCell.Value <= objIconSetRule.Value2 * MaxAxisValue * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value > objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThan Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value >= objIconSetRule.Value1 * MaxAxisValue * 0.01 AndAlso MyCell.Value < objIconSetRule.Value2 * MaxAxisValue * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value < objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If
                     ElseIf objIconSetRule.Operator1 = IconSetsRuleOperatorEnum.GreaterThanOrEqualTo AndAlso objIconSetRule.Operator2 = IconSetsRuleOperatorEnum.LessThanOrEqualTo Then
                         If objIconSetRule.Type = IconSetsRuleTypeEnum.Percent Then
                             If MyCell.Value >= objIconSetRule.Value1 * MaxAxisValue * 0.01 AndAlso MyCell.Value <= objIconSetRule.Value2 * MaxAxisValue * 0.01 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         ElseIf objIconSetRule.Type = IconSetsRuleTypeEnum.Number Then
                             If MyCell.Value >= objIconSetRule.Value1 AndAlso MyCell.Value <= objIconSetRule.Value2 Then
-                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, IconImageList.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
+                                SetCellIcon(MyCell.IconSet.Index, MyCell.Index, ImageList16.Images(CInt(objIconSetRule.GetIconIndex(MyCell.IconSet.Definition.IconStyle))))
                                 MyCell.FormattingRule = objIconSetRule
                             End If
                         End If

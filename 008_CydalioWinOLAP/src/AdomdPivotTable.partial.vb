@@ -96,8 +96,8 @@ Partial Public Class AdomdPivotTable
                         AddHandler mnuEditCellNote.Click, AddressOf Me.OnEditCellNote
                         AddHandler mnuRemoveCellNote.Click, AddressOf Me.OnRemoveCellNote
 
-                        mnuEditCellNote.Image = Me.ImageList.Images(29)
-                        mnuRemoveCellNote.Image = Me.ImageList.Images(7)
+                        mnuEditCellNote.Image = Me.ImageList16.Images(29)
+                        mnuRemoveCellNote.Image = Me.ImageList16.Images(7)
 
                         PopupMenu.Items.Add(mnuEditCellNote)
                         PopupMenu.Items.Add(mnuRemoveCellNote)
@@ -108,7 +108,7 @@ Partial Public Class AdomdPivotTable
                     If myCellNote Is Nothing = False Then
                         mnuAddCellNote.Tag = myCellNote
                         AddHandler mnuAddCellNote.Click, AddressOf Me.OnAddCellNote
-                        mnuAddCellNote.Image = Me.ImageList.Images(29)
+                        mnuAddCellNote.Image = Me.ImageList16.Images(29)
 
                         PopupMenu.Items.Add(mnuAddCellNote)
                     End If
