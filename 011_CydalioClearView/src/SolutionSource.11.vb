@@ -233,7 +233,7 @@ Partial Public Class SolutionSource
       If Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(items.Tag, SolutionFile)) Then
          ' Content that is not ReportSheetTypes throws here. Nothing content passes the cast
          ' and is caught on the next line.
-         sheetTypes = CType(CType(items.Tag, SolutionFile).Content, ReportSheetTypes)
+         sheetTypes = CType(CType(items.Tag, SolutionFile).ReportSheetTypes, ReportSheetTypes)
          If Not sheetTypes Is Nothing Then
             ' The MDI parent form acts as the panel for the new window.
             panel = CType(Me.Caller, IPowerPanel)

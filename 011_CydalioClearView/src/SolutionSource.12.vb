@@ -245,7 +245,7 @@ Partial Public Class SolutionSource
                             newFile = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFile), Nothing)
                             If newFile IsNot Nothing Then
                                 ' Print File
-                                oTreeNode = New TreeNode(newFile.Title)
+                                oTreeNode = New TreeNode(newFile.Name)
                                 oTreeNode.ImageIndex = 36
                                 oTreeNode.SelectedImageIndex = 36
                                 oTreeNode.Tag = newFile

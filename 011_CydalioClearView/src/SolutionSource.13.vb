@@ -105,16 +105,16 @@ Partial Public Class SolutionSource
 
         ElseIf mnuEdit.Tag.GetType Is GetType(SolutionFile) Then
             MySolution = CType(mnuEdit.Tag, SolutionFile)
-            ReportSheets = CType(MySolution.ReportSheet, ReportSheetTypes)
+            ReportSheets = CType(MySolution.ReportSheetTypes, ReportSheetTypes)
 
             ' Count panels that already have a data source. At 0 nothing happens, at 1 that panel
             ' is applied without asking, and above 1 the user chooses.
             SourceCount = 0
             For Each SheetItem As ReportSheetType In ReportSheets
-                For Each GroupItem As ReportGroupType In SheetItem.ReportGroup
+                For Each GroupItem As ReportGroupType In SheetItem.ReportGroupTypes
                     ' ReportPanel may be Nothing or empty, so a group may have no panels.
-                    If GroupItem.ReportPanel Is Nothing = False AndAlso GroupItem.ReportPanel.Count > 0 Then
-                        For Each PanelItem As ReportPanelType In GroupItem.ReportPanel
+                    If GroupItem.ReportPanelTypes Is Nothing = False AndAlso GroupItem.ReportPanelTypes.Count > 0 Then
+                        For Each PanelItem As ReportPanelType In GroupItem.ReportPanelTypes
                             If PanelItem.DataSource Is Nothing = False Then SourceCount += 1
                         Next
                     End If
@@ -123,9 +123,9 @@ Partial Public Class SolutionSource
 
             If SourceCount = 1 Then
                 For Each SheetItem As ReportSheetType In ReportSheets
-                    For Each GroupItem As ReportGroupType In SheetItem.ReportGroup
-                        If GroupItem.ReportPanel Is Nothing = False AndAlso GroupItem.ReportPanel.Count > 0 Then
-                            For Each PanelItem As ReportPanelType In GroupItem.ReportPanel
+                    For Each GroupItem As ReportGroupType In SheetItem.ReportGroupTypes
+                        If GroupItem.ReportPanelTypes Is Nothing = False AndAlso GroupItem.ReportPanelTypes.Count > 0 Then
+                            For Each PanelItem As ReportPanelType In GroupItem.ReportPanelTypes
                                 If PanelItem.DataSource Is Nothing = False Then SetReportSolutionFromReportPanelType(PanelItem, MySolution)
                             Next
                         End If

@@ -54,14 +54,14 @@ Partial Public Class SolutionSource
         If Me.SolutionClient Is Nothing Then
             Exit Sub
 
-        ElseIf Me.SolutionClient.Item.Count = 0 Then
+        ElseIf Me.SolutionClient.Solutions.Count = 0 Then
             Exit Sub
         End If
 
         MyDataSource = Nothing
         ' With more than one solution, the dialog lists sources from all of them. With exactly
         ' one, only that solution's sources are offered.
-        MyVisible = Me.SolutionClient.Item.Count > 1
+        MyVisible = Me.SolutionClient.Solutions.Count > 1
 
         If MyVisible Then
             MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
@@ -81,7 +81,7 @@ Partial Public Class SolutionSource
             End Try
 
         Else
-            MySolution = Me.SolutionClient.Item(0)
+            MySolution = Me.SolutionClient.Solutions(0)
             If MySolution Is Nothing Then Exit Sub
             If MySolution.DataSourceClient Is Nothing Then Exit Sub
 
@@ -168,7 +168,7 @@ Partial Public Class SolutionSource
             MyReportPanel = New ReportPanelType(QueryTypeEnum.MDX, MyPivotData, "PowerPanel 1", QueryUsageMode.Normal)
 
             MyGroup.ReportPanelTypes.Add(MyReportPanel)
-            MyWorksheet.ReportGroups.Add(MyGroup)
+            MyWorksheet.ReportGroupTypes.Add(MyGroup)
 
             MyWorksheets.Add(MyWorksheet)
             ' The power panel must also implement IExecuteDocuments, or this cast throws
@@ -238,7 +238,7 @@ Partial Public Class SolutionSource
             MyReportPanel = New ReportPanelType(QueryTypeEnum.DAX, MyData, "PowerPanel 1", QueryUsageMode.Normal)
 
             MyGroup.ReportPanelTypes.Add(MyReportPanel)
-            MyWorksheet.ReportGroups.Add(MyGroup)
+            MyWorksheet.ReportGroupTypes.Add(MyGroup)
 
             MyWorksheets.Add(MyWorksheet)
             CType(MyPowerPanel, IExecuteDocuments).Execute(MyWorksheets, True)
@@ -265,12 +265,12 @@ Partial Public Class SolutionSource
         If Me.SolutionClient Is Nothing Then
             Exit Sub
 
-        ElseIf Me.SolutionClient.Item.Count = 0 Then
+        ElseIf Me.SolutionClient.Solutions.Count = 0 Then
             Exit Sub
         End If
 
         MyDataSource = Nothing
-        MyVisible = Me.SolutionClient.Item.Count > 1
+        MyVisible = Me.SolutionClient.Solutions.Count > 1
 
         If MyVisible Then
             MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
@@ -288,7 +288,7 @@ Partial Public Class SolutionSource
             End Try
 
         Else
-            MySolution = Me.SolutionClient.Item(0)
+            MySolution = Me.SolutionClient.Solutions(0)
             If MySolution Is Nothing Then Exit Sub
             If MySolution.DataSourceClient Is Nothing Then Exit Sub
 

@@ -119,7 +119,7 @@ Partial Public Class SolutionSource
 
                 If MyFile.IsComponentFile Then
 
-                    MyChildParentNode = New TreeNode(MyFile.FileDescription)
+                    MyChildParentNode = New TreeNode(MyFile.Name)
                     MyChildParentNode.SelectedImageIndex = 36
                     MyChildParentNode.ImageIndex = 36
                     MyChildParentNode.Tag = MyFile
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
 
         mvarFindNode = Nothing
         ' MyDestFile must not be Nothing, since it is used without a check.
-        FindTreeNode(MyDestFile.ParentFolder, Me.Nodes)
+        FindTreeNode(MyDestFile.SolutionFolder, Me.Nodes)
 
         If mvarFindNode Is Nothing Then
             Return
@@ -222,7 +222,7 @@ Partial Public Class SolutionSource
             For Each MyParentNode In mvarFindNode.Nodes
                 If Not MyParentNode.Tag Is Nothing AndAlso MyParentNode.Tag.GetType Is GetType(SolutionFile) Then
                     MyParentFile = CType(MyParentNode.Tag, SolutionFile)
-                    If String.Equals(MyDestFile.FilePath.ToUpper, MyParentFile.FilePath.ToUpper) Then
+                    If String.Equals(MyDestFile.FullName.ToUpper, MyParentFile.FullName.ToUpper) Then
                         sourceFound = True
                     End If
                 End If
@@ -232,7 +232,7 @@ Partial Public Class SolutionSource
 
         If Not sourceFound Then
 
-            MyNode = New TreeNode(MyDestFile.FileDescription)
+            MyNode = New TreeNode(MyDestFile.Name)
             MyNode.SelectedImageIndex = 36
             MyNode.ImageIndex = 36
             MyNode.Tag = MyDestFile

@@ -131,7 +131,7 @@ Partial Public Class SolutionSource
                             End If
                         End If
                     Case MyNode.Tag.GetType Is GetType(SolutionFile)
-                        Dim MySolutionFile As String = CType(MyNode.Tag, SolutionFile).SolutionFileName
+                        Dim MySolutionFile As String = CType(MyNode.Tag, SolutionFile).FullName
 
                         If MySource.ToLower.StartsWith(MySolutionFile.ToLower) Then
                             mvarFindNode = MyNode

@@ -275,7 +275,7 @@ Partial Public Class SolutionSource
                         CType(Me.SolutionClient, ISolutionClientObjects).OnCloseDocument(reportFile)
                     End If
 
-                    solutionFolder2 = CType(reportFile.Parent, SolutionFolder)
+                    solutionFolder2 = CType(reportFile.SolutionFolder, SolutionFolder)
 
                     ' With no parent folder the method returns before the file is deleted,
                     ' although an open report has already been closed at this point.
@@ -283,7 +283,7 @@ Partial Public Class SolutionSource
 
                     ' File.Delete does not throw when the file is already missing, so the node
                     ' and list entry are still removed.
-                    File.Delete(reportFile.FileName)
+                    File.Delete(reportFile.FullName)
 
                     If Not mvarSelectedNode Is Nothing AndAlso _
                        Not mvarSelectedNode.Tag Is Nothing AndAlso _

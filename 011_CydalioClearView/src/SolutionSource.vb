@@ -126,15 +126,15 @@ Partial Public Class SolutionSource
         ' nodes.
         Nodes.Clear()
 
-        If Not mvarSolutionClient.SolutionList Is Nothing Then
+        If Not mvarSolutionClient.Solutions Is Nothing Then
             Dim myEnum As System.Collections.Generic.List(Of Solution).Enumerator
             ' The Nothing check covers only null. The cast throws InvalidCastException if
             ' SolutionList is not a List(Of Solution).
-            myEnum = CType(mvarSolutionClient.SolutionList, System.Collections.Generic.List(Of Solution)).GetEnumerator
+            myEnum = CType(mvarSolutionClient.Solutions, System.Collections.Generic.List(Of Solution)).GetEnumerator
 
             ' Small lists open expanded. For example, 2 solutions are expanded and 3 stay
             ' collapsed. An empty list adds no nodes.
-            Dim ExpandDefault As Boolean = (mvarSolutionClient.SolutionList.Count <= 2)
+            Dim ExpandDefault As Boolean = (mvarSolutionClient.Solutions.Count <= 2)
 
             Do While myEnum.MoveNext
 
