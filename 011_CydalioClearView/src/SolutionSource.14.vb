@@ -131,7 +131,7 @@ Partial Public Class SolutionSource
         Dim PowerDAXEditor As PowerDAXEditor
         Dim TypeComparison As Boolean
 
-        CurrentPowerPanel = CType(GetActivePowerPanel(), IPowerPanel)
+        CurrentPowerPanel = CType(Me.Caller, IPowerPanel)
 
         If CurrentPowerPanel Is Nothing Then
             Exit Sub
@@ -259,11 +259,11 @@ Partial Public Class SolutionSource
         Dim OlapSourceBuilder As Cydalio.OlapParser.ParserBuilder
         Dim PowerMDXDesigner As PowerMDXDesigner
 
-        If Me.SolutionManager Is Nothing Then
+        If Me.SolutionClient Is Nothing Then
             Return Nothing
         End If
 
-        If Me.SolutionManager.Solutions.Count = 0 Then
+        If Me.SolutionClient.Solutions.Count = 0 Then
             Return Nothing
         End If
 
@@ -271,7 +271,7 @@ Partial Public Class SolutionSource
 
         ' The solution attached to this workbook's document is preferred. Otherwise the first
         ' loaded solution is used.
-        IBaseDocument = CType(Me.ParentPanel.Document, Cydalio.Win.OLAP.Source.IBaseDocument)
+        IBaseDocument = CType(Me.Caller.CurrentDocument, Cydalio.Win.OLAP.Source.IBaseDocument)
 
         '<summary>
         '-Only if this workbook contains the solution document
@@ -281,7 +281,7 @@ Partial Public Class SolutionSource
         End If
 
         If Solution Is Nothing Then
-            Solution = Me.SolutionManager.Solutions(0)
+            Solution = Me.SolutionClient.Solutions(0)
         End If
 
         If Solution Is Nothing Then
@@ -294,7 +294,7 @@ Partial Public Class SolutionSource
 
         DataSource = Nothing
 
-        DialogueSelectDataSource = New Cydalio.Win.Connection.DialogSelectDataSource(CType(Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient), CType(Me.ParentPanel.ImageList, System.Windows.Forms.ImageList), "MSOLAP", Me.ColorSchema, Me)
+        DialogueSelectDataSource = New Cydalio.Win.Connection.DialogSelectDataSource(CType(Solution.DataSourceClient, Cydalio.Solutions.DataSourceClient), CType(Me.Caller.ImageList16, System.Windows.Forms.ImageList), "MSOLAP", Me.ColorSchema, Me)
         Try
             DialogueSelectDataSource.License = Me.License
             DialogueSelectDataSource.ShowDialog(Me)
@@ -332,7 +332,7 @@ Partial Public Class SolutionSource
             Return Nothing
         End If
 
-        CurrentPowerPanel = CType(GetActivePowerPanel(), IPowerPanel)
+        CurrentPowerPanel = CType(Me.Caller, IPowerPanel)
 
         If CurrentPowerPanel Is Nothing Then
             Return Nothing

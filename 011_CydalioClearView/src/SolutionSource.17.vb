@@ -124,7 +124,7 @@ Partial Public Class SolutionSource
 
         ' The active power panel is needed both to open the editor and to run the report, so
         ' nothing is shown without one.
-        MyPowerPanel = SolutionSource.Power.IPowerPanel
+        MyPowerPanel = Me.Caller
         If MyPowerPanel Is Nothing Then Exit Sub
 
         MyVisible = MyDataSource Is Nothing
@@ -199,7 +199,7 @@ Partial Public Class SolutionSource
         Dim MyWorksheet As ReportSheetType
         Dim MyWorksheets As ReportSheetTypes
 
-        MyPowerPanel = SolutionSource.Power.IPowerPanel
+        MyPowerPanel = Me.Caller
         If MyPowerPanel Is Nothing Then Exit Sub
 
         MyVisible = MyDataSource Is Nothing

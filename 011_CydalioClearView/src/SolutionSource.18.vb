@@ -198,7 +198,7 @@ Partial Public Class SolutionSource
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, Parser, "PowerPanel 1", QueryUsageMode.Normal)
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, Parser, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
@@ -214,7 +214,7 @@ Partial Public Class SolutionSource
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.OLAP, MyDataSource, "PowerPanel 1", QueryUsageMode.Normal)
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyDataSource, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)

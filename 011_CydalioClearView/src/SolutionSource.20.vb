@@ -219,10 +219,10 @@ Partial Public Class SolutionSource
       Dim MyOlap As Boolean
       Dim MyFileData As DataSource
       ' False when there is no data source folder or it holds no solutions.
-      If Me.DataSourceFolder Is Nothing Then
+      If Me.SolutionClient Is Nothing Then
         MyOlap = False
-      ElseIf Me.DataSourceFolder.Solutions IsNot Nothing AndAlso Me.DataSourceFolder.Solutions.Count > 0 Then
-        For Each MySolution As Solution In Me.DataSourceFolder.Solutions
+      ElseIf Me.SolutionClient.Solutions IsNot Nothing AndAlso Me.SolutionClient.Solutions.Count > 0 Then
+        For Each MySolution As Solution In Me.SolutionClient.Solutions
           ' Solutions with no data source collection or no items are skipped.
           If Not (MySolution.DataSourceClient Is Nothing OrElse MySolution.DataSourceClient.DataSources.Count <= 0) Then
             For Each MyFileData In MySolution.DataSourceClient.DataSources

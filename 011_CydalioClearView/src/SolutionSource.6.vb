@@ -180,11 +180,11 @@ Partial Public Class SolutionSource
     Public ReadOnly Property SolutionClient() As SolutionClient
         Get
             ' The client is created on first access when it is Nothing and reused afterwards.
-            If ActiveSolutionClient Is Nothing Then
-                ActiveSolutionClient = New SolutionClient()
+            If mvarSolutionClient Is Nothing Then
+                mvarSolutionClient = New SolutionClient()
             End If
 
-            Return ActiveSolutionClient
+            Return mvarSolutionClient
         End Get
     End Property
 
@@ -234,7 +234,7 @@ Partial Public Class SolutionSource
             For Each ASavedSolution As Solution In SolutionClient.RegisteredSolutions
 
                 ' Check to see if the path belongs to a registered solution
-                If sSolutionPath.Equals(ASavedSolution.Path) Then
+                If sSolutionPath.Equals(ASavedSolution.DisplayLocation) Then
                     Dim sMsg2 As String
                     sMsg2 = "Cannot add solution" & vbCr
                     sMsg2 = sMsg2 & "Solution cannot be created inside another solution." & vbCr

@@ -50,7 +50,7 @@ Partial Public Class SolutionSource
 
         objnew = Nothing
 
-        Using objfrm As New DialogFolder(Me.FindForm, objfld.Path)
+        Using objfrm As New DialogFolder(Me.FindForm, objfld.DisplayLocation)
 
             objfrm.ShowDialog(Me)
 

@@ -222,7 +222,7 @@ Partial Public Class SolutionSource
 
                         ' Recursive delete removes every file and subfolder under the path. If
                         ' it throws, the tree node and the Folders entry are kept.
-                        Directory.Delete(solutionFolder.Path, True)
+                        Directory.Delete(solutionFolder.DisplayLocation, True)
 
                         If Not mvarSelectedNode Is Nothing AndAlso _
                            Not mvarSelectedNode.Tag Is Nothing AndAlso _
