@@ -245,20 +245,20 @@ Partial Public Class RepositorySource
         Dim MyApplicationError As ApplicationError = Nothing
         Dim MyCredentials As ICredentials = Nothing
 
-        MyLoop = NodeContext Is Nothing
+        MyLoop = mvarSelectedNode Is Nothing
 
         If MyLoop Then Exit Sub
 
-        MyLoop = NodeContext.Tag Is Nothing
+        MyLoop = mvarSelectedNode.Tag Is Nothing
 
         If MyLoop Then Exit Sub
 
         ' Only a node whose tag is exactly a PowerPanelsRepository is handled.
-        MyLoop = Not (NodeContext.Tag.GetType() Is GetType(PowerPanelsRepository))
+        MyLoop = Not (mvarSelectedNode.Tag.GetType() Is GetType(PowerPanelsRepository))
 
         If MyLoop Then Exit Sub
 
-        MyPowerPanelsRepository = CType(NodeContext.Tag, PowerPanelsRepository)
+        MyPowerPanelsRepository = CType(mvarSelectedNode.Tag, PowerPanelsRepository)
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -275,7 +275,7 @@ Partial Public Class RepositorySource
             If MyLoop Then
                 ' Children are cleared only after sign-in succeeds, so a failed sign-in keeps the
                 ' nodes already shown.
-                NodeContext.Nodes.Clear()
+                mvarSelectedNode.Nodes.Clear()
 
                 Dim MyReportGroups As ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, ReportGroups)
 
@@ -294,7 +294,7 @@ Partial Public Class RepositorySource
                         MyReportGroupNode.Tag = MyReportGroup
 
                         ' Add this node to parent node
-                        NodeContext.Nodes.Add(MyReportGroupNode)
+                        mvarSelectedNode.Nodes.Add(MyReportGroupNode)
 
                         MyReportGroupNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                     Next
@@ -303,13 +303,13 @@ Partial Public Class RepositorySource
 
                 ' With no groups, the placeholder keeps the expand sign so the node can be
                 ' expanded later. Collapsing keeps it hidden.
-                MyLoop = NodeContext.Nodes.Count > 0
+                MyLoop = mvarSelectedNode.Nodes.Count > 0
 
                 If MyLoop Then
-                    NodeContext.Expand()
+                    mvarSelectedNode.Expand()
                 Else
-                    NodeContext.Nodes.Add(New TreeNode("_node_Dummy_"))
-                    NodeContext.Collapse()
+                    mvarSelectedNode.Nodes.Add(New TreeNode("_node_Dummy_"))
+                    mvarSelectedNode.Collapse()
                 End If
 
             End If
