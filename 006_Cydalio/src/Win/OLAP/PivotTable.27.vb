@@ -188,7 +188,7 @@ Namespace Win.OLAP
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)) Then
                     MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 ElseIf (MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet)) Then
-                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                    MyCurrentHierarchy = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                 Else
                     MyCurrentHierarchy = Nothing
                 End If

@@ -71,7 +71,7 @@ Namespace Win.OLAP
                     MyHierarchy = DirectCast(MyDataObject, CalculatedMember).Hierarchy
 
                 Case MyDataObject.GetType() Is GetType(CalculatedSet)
-                    MyHierarchy = DirectCast(MyDataObject, CalculatedSet).ParentHierarchy
+                    MyHierarchy = DirectCast(MyDataObject, CalculatedSet).Heirarchy
 
                 Case MyDataObject.GetType() Is GetType(NamedSet)
                     MySet = DirectCast(MyDataObject, NamedSet)
@@ -130,7 +130,7 @@ Namespace Win.OLAP
             End If
 
             ' A hierarchy used only as a filter may still be dropped onto the table.
-            If mIndex = PivotAxisIndex.Filter Then
+            If mIndex = PivotAxisIndex.AxisIndexFilter Then
                 Return False
             End If
 

@@ -130,25 +130,6 @@ Partial Public MustInherit Class PivotTable
         End Get
     End Property
 
-    ''' <summary>
-    ''' Copies only these seven display settings. Every other part of MyMdxQuery keeps its own
-    ''' values.
-    ''' </summary>
-    Protected Overridable Sub SavePivotCommand(ByVal MyMdxQuery As Cydalio.Solutions.PivotQuery)
-        ' With no PivotQuery the target is left untouched. MyMdxQuery is only dereferenced past
-        ' this check, so it must not be Nothing once a PivotQuery exists.
-        If PivotQuery Is Nothing Then
-            Exit Sub
-        End If
-
-        MyMdxQuery.IsDesignMode = PivotQuery.IsDesignMode
-        MyMdxQuery.IsTreeView = PivotQuery.IsTreeView
-        MyMdxQuery.ShowColumnFooter = PivotQuery.ShowColumnFooter
-        MyMdxQuery.ShowRowFooter = PivotQuery.ShowRowFooter
-        MyMdxQuery.ShopSliceGenerator = PivotQuery.ShopSliceGenerator
-        MyMdxQuery.GrandTotalCalculator = PivotQuery.GrandTotalCalculator
-        MyMdxQuery.ShowEmptyCells = PivotQuery.ShowEmptyCells
-    End Sub
 #End Region
 #End Region
 End Class
