@@ -30,33 +30,6 @@ Namespace Win.OLAP
 
 #Region " 1) Taille colonnes/lignes "
 
-        Protected Property FixedColumnWidth() As Integer
-            Get
-                ' When sizes are not kept, any stored width is ignored rather than cleared, so it
-                ' comes back if KeepColumnSizes is turned on again.
-                If Not Me.KeepColumnSizes Then
-                    ' -1 stands for no stored size.
-                    Return -1
-                End If
-
-                Dim pv As PivotProperty = Me.PivotProperties.Item("FixedColumnWidth")
-                If Not pv Is Nothing AndAlso Not pv.Value Is Nothing Then
-                    Return CInt(pv.Value)
-                End If
-
-                Return -1
-
-            End Get
-
-            Set(ByVal value As Integer)
-                ' The value is dropped silently when column sizes are not kept; a later read then
-                ' returns -1.
-                If Me.KeepColumnSizes Then
-                    Me.PivotProperties.SetProperty("FixedColumnWidth", GetType(Integer), value)
-                End If
-            End Set
-        End Property
-
         Protected Property RowHeight() As Integer
             Get
                 Dim bSkip As Boolean = Not Me.KeepRowSizes

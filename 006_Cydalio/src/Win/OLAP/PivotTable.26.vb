@@ -132,54 +132,6 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Protected Overridable Sub ParsePivotParameters(ByVal MyPivotQuery As PivotQuery)
-            Dim oXmlNodeListPivotParameters As XmlNode
-            Dim ParameterNode As XmlNode
-            Dim Parameter As PivotParameter
-
-            oXmlNodeListPivotParameters = MyPivotQuery.PivotParametersNode
-            If oXmlNodeListPivotParameters Is Nothing Then Return
-            If oXmlNodeListPivotParameters.ChildNodes Is Nothing Then Return
-            If oXmlNodeListPivotParameters.ChildNodes.Count = 0 Then Return
-
-            For Each ParameterNode In oXmlNodeListPivotParameters.ChildNodes
-                ' The element name must equal the PivotParameter type name exactly.
-                If ParameterNode.Name = GetType(PivotParameter).Name AndAlso ParameterNode.ChildNodes IsNot Nothing AndAlso ParameterNode.ChildNodes.Count > 0 Then
-                    ' The parameter is built with this table as its owner before parsing.
-                    Parameter = New PivotParameter(Me)
-                    ' Parameters whose Parse returns False are discarded; valid ones are appended
-                    ' to the existing Parameters.
-                    If Parameter.Parse(ParameterNode) Then
-                        Me.PivotParameters.Add(Parameter)
-                    End If
-                End If
-            Next
-
-        End Sub
-
-        Protected Overridable Sub ParseCellNotes(ByVal MyPivotQuery As PivotQuery)
-            Dim oXmlNodeListPivotCellNotes As XmlNode
-            Dim oNote As XmlNode
-            Dim CellNote As PivotCellNote
-
-            oXmlNodeListPivotCellNotes = MyPivotQuery.PivotCellNotesNode
-            If (oXmlNodeListPivotCellNotes Is Nothing) Then Return
-            If (oXmlNodeListPivotCellNotes.ChildNodes Is Nothing) Then Return
-            If (oXmlNodeListPivotCellNotes.ChildNodes.Count = 0) Then Return
-
-            For Each oNote In oXmlNodeListPivotCellNotes.ChildNodes
-                If oNote.Name = GetType(PivotCellNote).Name AndAlso oNote.ChildNodes IsNot Nothing AndAlso oNote.ChildNodes.Count > 0 Then
-                    CellNote = New PivotCellNote
-                    ' Notes whose Parse returns False are discarded; valid ones are appended to
-                    ' the existing PivotCellNotes.
-                    If CellNote.Parse(oNote) Then
-                        Me.PivotCellNotes.Add(CellNote)
-                    End If
-                End If
-            Next
-
-        End Sub
-
 #End Region
 
 

@@ -64,38 +64,6 @@ Partial Public MustInherit Class PivotTable
     End Property
 
 
-    Public ReadOnly Property SortColor() As System.Drawing.Brush
-        Get
-            Const MORE_BIT As Short = 2
-            Const LESS_BIT As Short = 32
-            Const A2Z_BIT As Short = 4
-            Const Z2A_BIT As Short = 64
-
-            ' SortFlag is matched as a whole value, not bit by bit. Only 2+4=6 and 2+64=66 give
-            ' Tomato, and only 32+4=36 and 32+64=96 give Blue. Zero, or any other combination,
-            ' falls through to the scheme colour.
-            Select Case SortFlag
-                Case (MORE_BIT + A2Z_BIT), (MORE_BIT + Z2A_BIT)
-                    Return Brushes.Tomato
-                Case (LESS_BIT + A2Z_BIT), (LESS_BIT + Z2A_BIT)
-                    Return Brushes.Blue
-                Case Else
-                    ' With no sort marker set, the brush follows the scheme. Unlisted schemes get
-                    ' Black, as Blue does.
-                    Select Case ColorSchema
-                        Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
-                            Return Brushes.Black
-                        Case ColorSchemaEnum.Office2007Silver, ColorSchemaEnum.Office2010Silver
-                            Return Brushes.DimGray
-                        Case ColorSchemaEnum.Office2007Black, ColorSchemaEnum.Office2010Black
-                            Return Brushes.White
-                        Case Else
-                            Return Brushes.Black
-                    End Select
-            End Select
-        End Get
-    End Property
-
     ''' <summary>
     ''' Returns Nothing when there is no QueryToolBar or the mode is not Report, Chart or Pivot,
     ''' because the getter then ends without a Return.

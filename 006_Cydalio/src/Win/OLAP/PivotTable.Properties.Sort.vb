@@ -1,0 +1,66 @@
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports System.Xml.XPath
+Imports System.Data.SqlClient
+Imports Cydalio.Common.Utility
+Imports Cydalio.Common.Convertor
+Imports Cydalio.Common.Constants
+Imports Cydalio.DBServer.Utility
+Imports Cydalio.Solutions.Query
+Imports Cydalio.Olap.Constants
+Imports Cydalio.Olap.EventArguments
+Imports Cydalio.Olap.Server
+Imports Cydalio.Olap.ObjectFinder
+Imports Cydalio.Win.Visual.Controls
+Imports Cydalio.Win.Visual.OlapConstants
+Imports Cydalio.Win.Visual.EventArguments
+Imports Cydalio.Win.Visual.Controls.Editors
+Imports Cydalio.Solutions.Constants
+Imports C1.Win.C1Input
+Imports C1.Win.C1Command
+Imports C1.Win.C1Chart
+Imports System.Drawing
+
+Namespace Win.OLAP
+Partial Public MustInherit Class PivotTable
+    Inherits C1.Win.C1FlexGrid.C1FlexGrid
+
+' Moved out of PivotTable.Properties.vb: SortColor is written against another design of the class
+' (names that exist nowhere in this program); nothing calls them, so they stay out of the build (README).
+
+    Public ReadOnly Property SortColor() As System.Drawing.Brush
+        Get
+            Const MORE_BIT As Short = 2
+            Const LESS_BIT As Short = 32
+            Const A2Z_BIT As Short = 4
+            Const Z2A_BIT As Short = 64
+
+            ' SortFlag is matched as a whole value, not bit by bit. Only 2+4=6 and 2+64=66 give
+            ' Tomato, and only 32+4=36 and 32+64=96 give Blue. Zero, or any other combination,
+            ' falls through to the scheme colour.
+            Select Case SortFlag
+                Case (MORE_BIT + A2Z_BIT), (MORE_BIT + Z2A_BIT)
+                    Return Brushes.Tomato
+                Case (LESS_BIT + A2Z_BIT), (LESS_BIT + Z2A_BIT)
+                    Return Brushes.Blue
+                Case Else
+                    ' With no sort marker set, the brush follows the scheme. Unlisted schemes get
+                    ' Black, as Blue does.
+                    Select Case ColorSchema
+                        Case ColorSchemaEnum.Office2007Blue, ColorSchemaEnum.Office2010Blue
+                            Return Brushes.Black
+                        Case ColorSchemaEnum.Office2007Silver, ColorSchemaEnum.Office2010Silver
+                            Return Brushes.DimGray
+                        Case ColorSchemaEnum.Office2007Black, ColorSchemaEnum.Office2010Black
+                            Return Brushes.White
+                        Case Else
+                            Return Brushes.Black
+                    End Select
+            End Select
+        End Get
+    End Property
+
+End Class
+End Namespace
