@@ -124,6 +124,28 @@ Namespace Win.OLAP
             End Set
         End Property
 
+        ' Whether RowHeight and ColumnWidth keep the sizes saved with the table; a missing flag
+        ' means they are not kept.
+        Public Property KeepRowSizes() As Boolean
+            Get
+                Dim pv As PivotProperty = Me.PivotProperties.Item("KeepRowSizes")
+                Return Not pv Is Nothing AndAlso Not pv.Value Is Nothing AndAlso CBool(pv.Value)
+            End Get
+            Set(ByVal MyValue As Boolean)
+                Me.PivotProperties.SetProperty("KeepRowSizes", GetType(Boolean), MyValue)
+            End Set
+        End Property
+
+        Public Property KeepColumnSizes() As Boolean
+            Get
+                Dim pv As PivotProperty = Me.PivotProperties.Item("KeepColumnSizes")
+                Return Not pv Is Nothing AndAlso Not pv.Value Is Nothing AndAlso CBool(pv.Value)
+            End Get
+            Set(ByVal MyValue As Boolean)
+                Me.PivotProperties.SetProperty("KeepColumnSizes", GetType(Boolean), MyValue)
+            End Set
+        End Property
+
 #End Region
 
 
