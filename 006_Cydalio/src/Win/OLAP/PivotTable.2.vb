@@ -303,8 +303,8 @@ Namespace Win.OLAP
             Dim mySheetType As New ReportSheetType("Sheet 1", MySolution)
             Dim myReportSheetTypes As ReportSheetTypes
 
-            myGroupType.Add(myPanelType)
-            mySheetType.Add(myGroupType)
+            myGroupType.ReportPanelTypes.Add(myPanelType)
+            mySheetType.ReportGroupTypes.Add(myGroupType)
 
             myReportSheetTypes = New ReportSheetTypes
             myReportSheetTypes.Add(mySheetType)
