@@ -29,7 +29,7 @@ Namespace Win.OLAP
 #Region " class Event functions "
 
         Protected Overridable Sub OnMeDragDrop(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs)
-            Call Me.DropItem(EventArgs.Data.GetData(mvarDragItem))
+            Call Me.DropItemOnPivotTable(EventArgs.Data.GetData(mvarDragItem))
             mvarDragItem = String.Empty
         End Sub
 
@@ -117,8 +117,8 @@ Namespace Win.OLAP
 
             ' This is an exact type match, so a host whose type derives from SmartPanel is not
             ' focused.
-            If Me.Host IsNot Nothing AndAlso Me.Host.GetType Is GetType(SmartPanel) Then
-                MyPanel = CType(Me.Host, SmartPanel)
+            If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType Is GetType(SmartPanel) Then
+                MyPanel = CType(Me.Parent, SmartPanel)
                 Call MyPanel.Focus()
             End If
         End Sub
