@@ -154,12 +154,12 @@ Partial Public MustInherit Class PivotTable
                 ' earlier per-measure looks are lost.
                 For Each _measure As PivotMeasure In Me.PivotMeasures
                     ' Get measure style
-                    _ct = Me.Styles.Item(_measure.StylePathName)
+                    _ct = Me.Styles.Item(_measure.Name)
                     If Not _ct Is Nothing Then
                         ' Set style
                         _ct.ParseString(MyNewStyle.BuildString())
-                        ' StyleString keeps the measure's own record in step with its grid style.
-                        _measure.StyleString = MyNewStyle.BuildString()
+                        ' Style keeps the measure's own record in step with its grid style.
+                        _measure.Style = MyNewStyle.BuildString()
                     End If
                 Next
 
@@ -182,7 +182,7 @@ Partial Public MustInherit Class PivotTable
                 Dim _colMeasure As PivotMeasure = Me.PivotMeasures.Item(MyNewStyle.Name)
 
                 If Not _colMeasure Is Nothing Then
-                    _colMeasure.StyleString = MyNewStyle.BuildString()
+                    _colMeasure.Style = MyNewStyle.BuildString()
                 End If
 
             End If
