@@ -805,7 +805,7 @@ Partial Class PowerDAXEditor
         Me.MdxEditor.EnableFolding = True
         Me.MdxEditor.IsIconBarVisible = False
         Me.MdxEditor.Location = New System.Drawing.Point(0, 21)
-        Me.MdxEditor.MdxText = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ShowEOLMarkers = True
         Me.MdxEditor.ShowHRuler = False

@@ -838,7 +838,7 @@ Partial Public Class PowerMDXEditor
         Me.MdxEditor.BackColor = System.Drawing.Color.White
         Me.MdxEditor.EnableFolding = False
         Me.MdxEditor.Location = New System.Drawing.Point(0, 21)
-        Me.MdxEditor.MdxQuery = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ShowEOLMarkers = True
         Me.MdxEditor.ShowHRuler = False

@@ -637,7 +637,7 @@ Partial Public Class PowerSQLEditor
         Me.MdxEditor.IsIconBarVisible = True
         Me.MdxEditor.IsReadOnly = False
         Me.MdxEditor.Location = New System.Drawing.Point(0, 21)
-        Me.MdxEditor.MdxText = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ShowEOLMarkers = True
         Me.MdxEditor.ShowHRuler = False
