@@ -87,6 +87,14 @@ Public Class MdxEditor
         End Get
 
     End Property
+    ''' <summary>
+    ''' The text area control the dialogs attach their drag and drop handlers to.
+    ''' </summary>
+    Public ReadOnly Property Editor() As TextAreaControl
+        Get
+            Return Me.ActiveTextAreaControl
+        End Get
+    End Property
     Public Overridable Property MdxCommand() As String
         Get
 

@@ -82,6 +82,16 @@ Namespace ICSharpCode.TextEditor
         Public Property EnableFolding As Boolean
         Public Property IsIconBarVisible As Boolean
         Public Property VRulerRow As Integer
+        ' Options the dialogs' designers set; this stand-in keeps them as plain settings.
+        Public Property Outlining As Boolean
+        Public Property ParseOnChange As Boolean
+        Public Property ShowAutoComplete As Boolean
+        Public Property ShowGutter As Boolean
+        Public Property ShowSelectionMargin As Boolean
+        Public Property ShowSyntaxColors As Boolean
+        Public Property ShowSyntaxHighlight As Boolean
+        Public Property ShowToolbar As Boolean
+        Public Property ShowToolTips As Boolean
 
     End Class
 

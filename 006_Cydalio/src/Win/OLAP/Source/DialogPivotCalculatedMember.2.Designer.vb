@@ -418,11 +418,11 @@ Partial Class DialogPivotCalculatedMember
         Me.MdxEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.MdxEditor.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MdxEditor.Location = New System.Drawing.Point(0, 149)
-        Me.MdxEditor.MdxQuery = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.Outlining = True
-        Me.MdxEditor.ReadOnly = False
-        Me.MdxEditor.ShowEndOfLine = False
+        Me.MdxEditor.IsReadOnly = False
+        Me.MdxEditor.ShowEOLMarkers = False
         Me.MdxEditor.ShowGutter = True
         Me.MdxEditor.ShowLineNumbers = True
         Me.MdxEditor.ShowSelectionMargin = True

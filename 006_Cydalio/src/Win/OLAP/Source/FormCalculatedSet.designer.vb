@@ -369,11 +369,11 @@ Partial Class FormCalculatedSet
         Me.MdxEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.MdxEditor.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MdxEditor.Location = New System.Drawing.Point(0, 113)
-        Me.MdxEditor.MdxFormula = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ShowAutoComplete = True
         Me.MdxEditor.ShowBookmarks = False
-        Me.MdxEditor.ShowFolding = False
+        Me.MdxEditor.EnableFolding = False
         Me.MdxEditor.ShowLineNumbers = True
         Me.MdxEditor.ShowSyntaxColors = True
         Me.MdxEditor.ShowToolbar = True

@@ -285,10 +285,10 @@ Partial Class FormNamedSet
         Me.MdxEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.MdxEditor.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MdxEditor.Location = New System.Drawing.Point(0, 148)
-        Me.MdxEditor.MdxText = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ShowAutoComplete = True
-        Me.MdxEditor.ShowFolding = False
+        Me.MdxEditor.EnableFolding = False
         Me.MdxEditor.ShowIndentGuides = False
         Me.MdxEditor.ShowLineNumbers = True
         Me.MdxEditor.ShowSyntaxHighlight = True

@@ -212,12 +212,12 @@ Partial Class ParameterValueSource
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.MdxEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.MdxEditor.Location = New System.Drawing.Point(4, 64)
-        Me.MdxEditor.MdxQuery = ""
+        Me.MdxEditor.MdxCommand = ""
         Me.MdxEditor.Name = "MdxEditor"
         Me.MdxEditor.ParseOnChange = True
-        Me.MdxEditor.ReadOnly = False
+        Me.MdxEditor.IsReadOnly = False
         Me.MdxEditor.ShowLineNumbers = False
-        Me.MdxEditor.ShowMatchingBrackets = True
+        Me.MdxEditor.ShowMatchingBracket = True
         Me.MdxEditor.ShowSelectionMargin = True
         Me.MdxEditor.ShowToolTips = True
         Me.MdxEditor.Size = New System.Drawing.Size(379, 199)
