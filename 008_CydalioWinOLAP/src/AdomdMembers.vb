@@ -63,7 +63,7 @@ Public Class AdomdMembers
 
 #Region "Get"
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As Microsoft.AnalysisServices.AdomdClient.Member
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As Microsoft.AnalysisServices.AdomdClient.Member
         Get
             Dim bFound As Boolean
             Dim oMember As Microsoft.AnalysisServices.AdomdClient.Member = Nothing

@@ -41,8 +41,8 @@ Public Class AxisMemberTests
         MyMembers.Add(MyMeasure)
         Assert.Equal("2023|2024", MyMembers.GetCaption())
         Assert.Equal("2023|2024|Sales Amount", MyMembers.GetCaption(True))
-        Dim MyYears As String = String.Join(",|", MyCellSet.Axes(1).Positions.Cast(Of Position).Select(Function(P) P.Members(0).UniqueName))
-        Assert.Equal("{|" & MyYears & ",|[Measures].[Sales Amount]|}", MyMembers.GetHeirarchyCommand(True))
+        Assert.Equal("{|" & MyMembers(0).UniqueName & ",|" & MyMembers(1).UniqueName & ",|[Measures].[Sales Amount]|}",
+                     MyMembers.GetHeirarchyCommand(True))
         Assert.Equal(2, MyMembers.Clone(True).Count)
         Assert.Equal(3, MyMembers.Clone().Count)
         Assert.Same(MyMeasure, MyMembers("[MEASURES].[SALES AMOUNT]"))
