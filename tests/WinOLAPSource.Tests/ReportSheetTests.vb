@@ -1,0 +1,131 @@
+Imports System.IO
+Imports Cydalio.Common.Constants
+Imports Cydalio.Common.Graph
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+Imports Xunit
+
+''' <summary>
+''' A report sheet lays out the groups and panels of its sheet type: read back from a report file,
+''' one viewer a group and one panel a panel type, in order, each panel keeping its type for the
+''' source that fills it; a panel cascades to the panels after it, across groups.
+''' </summary>
+Public Class ReportSheetTests
+
+    <Fact>
+    Public Sub ASheetIsBuiltFromTheGroupsAndPanelsReadBackFromItsReportFile()
+        Dim MyDirectory As String = Path.Combine(Path.GetTempPath(), "ReportSheetTests" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(MyDirectory)
+        Try
+            Dim MySolution As New Solution(New SolutionClient(), MyDirectory)
+            SolutionFile.CreateInstance(New SolutionFolder(MySolution, Nothing, MyDirectory), Path.Combine(MyDirectory, "Sales.Cydalio"))
+            Dim MyFile As SolutionFile = New SolutionFolder(MySolution, Nothing, MyDirectory).SolutionFiles.Single()
+
+            Dim MyTypes As New ReportSheetTypes
+            Dim MySheetType As New ReportSheetType("Overview", Nothing)
+            MySheetType.Direction = PanelDirection.Horizontal
+            MySheetType.ReportGroupTypes.Add(NewGroup("Top", "Links", "Notes"))
+            MySheetType.ReportGroupTypes.Add(NewGroup("Bottom", "Orders"))
+            MyTypes.Add(MySheetType)
+            MyFile.ReCreateDocument(MyTypes, MyFile.LinkedParameters, String.Empty, False)
+
+            MyFile = New SolutionFolder(MySolution, Nothing, MyDirectory).SolutionFiles.Single()
+            Using MySheet As New PlainSheet(MyFile.ReportSheetTypes.Single())
+                MySheet.InitialiseControls()
+
+                Assert.Equal(SmartPanelGrouper.PanelDirectionEnum.Horizontal, MySheet.MainPanel.PanelDirection)
+                Dim MyViewers = MySheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().ToList()
+                Assert.Equal({"Top", "Bottom"}, MyViewers.Select(Function(v) v.Name))
+                Assert.Equal({"Links", "Notes"}, MyViewers(0).SmartPanels.Cast(Of SmartPanel)().Select(Function(p) p.Name))
+                Assert.Equal({"Orders"}, MyViewers(1).SmartPanels.Cast(Of SmartPanel)().Select(Function(p) p.Name))
+                Dim MyFirst As SmartPanel = CType(MyViewers(0).SmartPanels(0), SmartPanel)
+                Assert.Same(MyFirst, MySheet.CurrentPanel)
+                Assert.Equal("Links", CType(MyFirst.Tag, ReportPanelType).Text)
+            End Using
+        Finally
+            Directory.Delete(MyDirectory, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub APanelCascadesToThePanelsAfterItAcrossGroups()
+        Dim MySheetType As New ReportSheetType("Overview", Nothing)
+        MySheetType.ReportGroupTypes.Add(NewGroup("Top", "Links", "Notes"))
+        MySheetType.ReportGroupTypes.Add(NewGroup("Bottom", "Orders"))
+        Using MySheet As New PlainSheet(MySheetType)
+            MySheet.InitialiseControls()
+            Dim MyPanels = MySheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().SelectMany(Function(v) v.SmartPanels.Cast(Of SmartPanel)()).ToList()
+
+            Assert.Equal({"Notes", "Orders"}, MySheet.NextCascadePanels(MyPanels(0)).Select(Function(p) p.Name))
+            Assert.Equal({"Orders"}, MySheet.NextCascadePanels(MyPanels(1)).Select(Function(p) p.Name))
+            Assert.Null(MySheet.NextCascadePanels(MyPanels(2)))
+        End Using
+    End Sub
+
+    Private Shared Function NewGroup(ByVal MyName As String, ParamArray MyPanels As String()) As ReportGroupType
+        Dim MyGroup As New ReportGroupType(MyName)
+        For Each MyPanel In MyPanels
+            MyGroup.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.WebBrowser, Nothing, MyPanel))
+        Next
+        Return MyGroup
+    End Function
+
+    ''' <summary>
+    ''' The least a sheet needs to stand: no document, and nothing run or added.
+    ''' </summary>
+    Private Class PlainSheet
+        Inherits Cydalio.Win.OLAP.Source.CVReportSheet
+
+        Public Sub New(ByVal MyType As ReportSheetType)
+            MyBase.New(Nothing, MyType)
+        End Sub
+
+        Public Overrides Sub ResetLanguage()
+        End Sub
+        Public Overrides Property Languages As LanguageEnum
+        Public Overrides Property ColorSchema As ColorSchemaEnum
+        Public Overrides ReadOnly Property ImageList16 As ImageList
+        Public Overrides ReadOnly Property ImageList32 As ImageList
+        Public Overrides ReadOnly Property SolutionPivotStyle As SolutionPivotStyle
+        Public Overrides ReadOnly Property IsAddGroupEnabled As Boolean
+        Public Overrides ReadOnly Property IsAddPanelEnabled As Boolean
+        Public Overrides ReadOnly Property IsRemoveGroupEnabled As Boolean
+        Public Overrides ReadOnly Property IsRemovePanelEnabled As Boolean
+        Public Overrides ReadOnly Property IsAllowCascadingEnabled As Boolean
+        Public Overrides Sub Execute()
+        End Sub
+        Public Overrides Sub Execute(ByRef MySmartPanelViewer As SmartPanelViewer)
+        End Sub
+        Public Overrides Sub Execute(ByRef MySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
+        End Sub
+        Public Overrides Sub RefreshAll()
+        End Sub
+        Public Overrides Sub RefreshAll(ByRef MySmartPanelViewer As SmartPanelViewer)
+        End Sub
+        Public Overrides Sub RefreshAll(ByRef MySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
+        End Sub
+        Protected Overrides Sub OnRaiseCurrentEvent(ByVal MyProperty As Cydalio.Win.OLAP.Source.CVDocumentEvents, ByVal MyData As Object)
+        End Sub
+        Public Overrides Sub AddGroup()
+        End Sub
+        Public Overrides Sub AddPanel(ByVal MyViewer As SmartPanelViewer)
+        End Sub
+        Public Overrides Sub AddPanel(ByVal MyIndex As Integer, ByVal MyViewer As SmartPanelViewer)
+        End Sub
+        Public Overrides Sub RemoveGroup(ByVal MyViewer As SmartPanelViewer, Optional ByVal MyFire As Boolean = True)
+        End Sub
+        Public Overrides Sub RemovePanel(ByVal MyPanel As SmartPanel)
+        End Sub
+        Public Overrides Sub ClearPanel(ByVal MyPanel As SmartPanel, Optional ByVal MyFireEvents As Boolean = False)
+        End Sub
+        Public Overrides ReadOnly Property PivotGraphSettings As PivotGraphSettings
+        Public Overrides Function GetReportSheet() As ReportSheetType
+            Return Me.ReportSheetType
+        End Function
+        Public Overrides Function GetSQLData(ByVal MyDataSource As DataSource) As Cydalio.Win.OLAP.SQLData
+            Return Nothing
+        End Function
+        Public Overrides Property CurrentEvent As Cydalio.Win.OLAP.Source.CVDocumentEvents
+    End Class
+
+End Class
