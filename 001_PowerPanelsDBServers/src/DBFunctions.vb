@@ -91,7 +91,7 @@ Public Class DBFunctions
     ''' <summary>
     ''' Returns the first entry whose name matches ignoring case, or Nothing.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As DBFunction
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As DBFunction
         Get
             Dim Category As DBFunction
             ' compruebo que todavia quedan funciones

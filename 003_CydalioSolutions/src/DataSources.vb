@@ -37,7 +37,7 @@ Public Class DataSources
         Return myreturnstring
     End Function
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As DataSource
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As DataSource
         Get
             Dim MyMessage As DataSource
             Dim IsExist As Boolean

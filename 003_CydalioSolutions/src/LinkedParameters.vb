@@ -18,7 +18,7 @@ Public Class LinkedParameters
     End Function
 
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As LinkedParameter
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As LinkedParameter
         Get
             If Me.Count <= 0 Then
                 Return Nothing

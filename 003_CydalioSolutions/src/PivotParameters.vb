@@ -10,7 +10,7 @@ Public Class PivotParameters
     ''' Names compare after ToUpper, so "abc" finds "ABC"; the first match wins, and Nothing comes
     ''' back when none matches or the list is empty.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As PivotParameter
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As PivotParameter
         Get
             If Me.Count <= 0 Then
                 Return Nothing

@@ -15,7 +15,7 @@ Public Class ReportSheets
     ''' Matches names case-insensitively and returns the first match, or Nothing when there is
     ''' none; Mykey must not be Nothing.
     ''' </summary>
-    Default Public ReadOnly Property Item(Mykey As String) As ReportSheet
+    Default Public Overloads ReadOnly Property Item(Mykey As String) As ReportSheet
         Get
 
             If Me.Count <= 0 Then Return Nothing

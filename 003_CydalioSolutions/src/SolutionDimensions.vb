@@ -45,7 +45,7 @@ Public Class SolutionDimensions
         Return False
     End Function
 
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As SolutionDimension
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As SolutionDimension
         Get
             If Me.Count <= 0 Then
                 Return Nothing

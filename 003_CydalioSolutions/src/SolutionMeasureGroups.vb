@@ -64,7 +64,7 @@ Public Class SolutionMeasureGroups : Inherits List(Of SolutionMeasureGroup)
     ''' <summary>
     ''' Returns the first match by name, or Nothing when none matches.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As SolutionMeasureGroup
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As SolutionMeasureGroup
         Get
             If Me.Count > 0 Then
                 For Each MyItem As SolutionMeasureGroup In Me

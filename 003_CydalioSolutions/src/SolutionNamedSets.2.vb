@@ -50,7 +50,7 @@ Public Class SolutionNamedSets : Inherits List(Of SolutionNamedSet)
         CheckingExistingItem = False
 
     End Function
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As SolutionNamedSet
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As SolutionNamedSet
 
         Get
 

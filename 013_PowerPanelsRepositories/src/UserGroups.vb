@@ -4,7 +4,7 @@ Public Class UserGroups
     ''' Matches the key against the default Guid text with hyphens and no braces, ignoring case. A
     ''' braced key never matches. A Nothing key throws once the list is non-empty.
     ''' </summary>
-    Default Public ReadOnly Property Item(ByVal Mykey As String) As UserGroup
+    Default Public Overloads ReadOnly Property Item(ByVal Mykey As String) As UserGroup
         Get
             If Me.Count <= 0 Then Return Nothing
             For Each iUser As UserGroup In Me

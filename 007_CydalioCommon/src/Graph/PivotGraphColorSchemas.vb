@@ -35,7 +35,7 @@ Public Class PivotGraphColorSchemas
     ''' <summary>
     ''' Returns Nothing when the list is empty or no name matches.
     ''' </summary>
-    Default Public ReadOnly Property [Item](ByVal MyKey As String) As PivotGraphColorSchema
+    Default Public Overloads ReadOnly Property [Item](ByVal MyKey As String) As PivotGraphColorSchema
         Get
             Dim MyCategory As PivotGraphColorSchema
             Dim TheCategory As PivotGraphColorSchema = Nothing
