@@ -27,6 +27,32 @@ Namespace Win.OLAP
 Partial Public MustInherit Class PivotTable
     Inherits C1.Win.C1FlexGrid.C1FlexGrid
 
+' Moved out of PivotTable.Properties.vb: SavePivotCommand was written against another design of
+' the query (a PivotQuery with IsDesignMode, IsTreeView, ShowColumnFooter, ShowRowFooter,
+' ShopSliceGenerator, GrandTotalCalculator and ShowEmptyCells, which Solutions.PivotQuery does
+' not have); nothing calls it, so it stays out of the build (README).
+
+    ''' <summary>
+    ''' Copies only these seven display settings. Every other part of MyMdxQuery keeps its own
+    ''' values.
+    ''' </summary>
+    Protected Overridable Sub SavePivotCommand(ByVal MyMdxQuery As Cydalio.Solutions.PivotQuery)
+        ' With no PivotQuery the target is left untouched. MyMdxQuery is only dereferenced past
+        ' this check, so it must not be Nothing once a PivotQuery exists.
+        If PivotQuery Is Nothing Then
+            Exit Sub
+        End If
+
+        MyMdxQuery.IsDesignMode = PivotQuery.IsDesignMode
+        MyMdxQuery.IsTreeView = PivotQuery.IsTreeView
+        MyMdxQuery.ShowColumnFooter = PivotQuery.ShowColumnFooter
+        MyMdxQuery.ShowRowFooter = PivotQuery.ShowRowFooter
+        MyMdxQuery.ShopSliceGenerator = PivotQuery.ShopSliceGenerator
+        MyMdxQuery.GrandTotalCalculator = PivotQuery.GrandTotalCalculator
+        MyMdxQuery.ShowEmptyCells = PivotQuery.ShowEmptyCells
+    End Sub
+
+
 ' Moved out of PivotTable.Properties.vb: SortColor is written against another design of the class
 ' (names that exist nowhere in this program); nothing calls them, so they stay out of the build (README).
 
