@@ -25,8 +25,8 @@ Namespace Win.OLAP
             Dim colfields As Integer = 0
             Dim rowfields As Integer = 0
 
-            rowfields = Me.RowFieldCount
-            colfields = Me.ColFieldCount
+            rowfields = Me.FixedColCount
+            colfields = Me.FixedRowCount
 
             If colfields <= 0 Then Exit Sub
             If rowfields <= 0 Then Exit Sub
@@ -158,7 +158,7 @@ Namespace Win.OLAP
                 Me.PivotProperties.SetProperty("AllowMergingOnRows", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Try
-                    For i = 0 To Me.RowFieldCount - 1
+                    For i = 0 To Me.FixedColCount - 1
                         Me.Cols(i).AllowMerging = Me.AllowMergingOnRows
                     Next
                 Catch ex As Exception
@@ -182,7 +182,7 @@ Namespace Win.OLAP
                 Me.PivotProperties.SetProperty("AllowMergingOnColumns", GetType(Boolean), MyValue)
                 Me.BeginUpdate()
                 Try
-                    For i = 0 To Me.ColFieldCount - 1
+                    For i = 0 To Me.FixedRowCount - 1
                         Me.Rows(i).AllowMerging = Me.AllowMergingOnColumns
                     Next
                 Catch ex As Exception

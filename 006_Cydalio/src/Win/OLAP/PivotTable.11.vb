@@ -68,7 +68,7 @@ Namespace Win.OLAP
         If StyleName = "FixedColumnHeaderStyle" OrElse StyleName = "FixedColumnHeaderStyleParent" Then
           ' Column header images go left or right according to the pivot style. Row header images
           ' are always on the left.
-          If Me.PivotStyle IsNot Nothing AndAlso Me.PivotStyle.ImagesOnLeft Then
+          If Me.ImagesOnLeft Then
             MyStyle.ImageAlign = ImageAlignEnum.LeftCenter
           Else
             MyStyle.ImageAlign = ImageAlignEnum.RightCenter
@@ -160,7 +160,7 @@ Namespace Win.OLAP
           ' A layout change is recorded only after the first entry exists and only while history
           ' is on.
           If Me.PivotHistories.Count > 0 AndAlso Me.IsHistoryOn AndAlso Me.ParserBuilder IsNot Nothing Then
-            Me.TrimHistory()
+            Me.UpdateHistory()
             Dim HistorySelected As New PivotHistory
             HistorySelected.Tag = Me.ParserBuilder.Clone(False)
             HistorySelected.DataSource = mvarDataSource
@@ -170,7 +170,7 @@ Namespace Win.OLAP
 
         Case PivotTableEvents.ResumeHistory
           If Me.IsHistoryOn AndAlso Me.ParserBuilder IsNot Nothing Then
-            Me.TrimHistory()
+            Me.UpdateHistory()
             Dim HistorySelected As New PivotHistory
             HistorySelected.Tag = Me.ParserBuilder.Clone(False)
             HistorySelected.DataSource = mvarDataSource
@@ -217,10 +217,6 @@ Namespace Win.OLAP
           End If
         End If
       End If
-    End Sub
-
-    Protected Overridable Sub ResetMe()
-      Me.ResetCoveredTable()
     End Sub
 
 

@@ -107,34 +107,5 @@ Partial Public MustInherit Class PivotTable
     End Sub
 
 
-    ''' <summary>
-    ''' this property is used to let you change the height of rows according to result grid 
-    ''' this is usefull change the height of second heading
-    ''' </summary>
-    ''' <value></value>
-    ''' <remarks></remarks>
-    Protected Property FixedRowHeight() As Integer
-        Get
-            ' -1 means no fixed height, both without print controls and when the property is
-            ' unset.
-            If Not Me.HasPrintControls Then
-                Return -1
-            End If
-            Dim Prop As PivotProperty = Me.PivotProperties("FixedRowHeight")
-            If Prop IsNot Nothing AndAlso Prop.Value IsNot Nothing Then
-                Return Prop.Value
-            Else
-                Return -1
-            End If
-        End Get
-        Set(ByVal value As Integer)
-            ' Without print controls the value is discarded, so a later read still returns -1.
-            If Not Me.HasPrintControls Then
-                Exit Property
-            End If
-            Me.PivotProperties.SetProperty("FixedRowHeight", GetType(Integer), value)
-
-        End Set
-    End Property
 End Class
 End Namespace

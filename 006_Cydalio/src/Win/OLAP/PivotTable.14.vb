@@ -141,7 +141,7 @@ Namespace Win.OLAP
                     Call Me.OnGridLeftMouseUp(EventArgs)
                 End If
             ElseIf Me.QueryUsageMode = Solutions.QueryUsageMode.SnapshotAnalysis Then
-                If Me.CurrentSnapshot Is Nothing Then Exit Sub
+                If Not Me.IsSnapshotConnected Then Exit Sub
 
                 MyAction = EventArgs.Button
                 If MyAction = Windows.Forms.MouseButtons.Right Then

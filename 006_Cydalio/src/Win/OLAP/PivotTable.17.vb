@@ -77,8 +77,8 @@ Partial Public MustInherit Class PivotTable
             ' Row Header fixed
             If Not Me.Styles.Item("FixedRowHeaderStyle") Is Nothing Then
                 ctRow = Me.Styles.Item("FixedRowHeaderStyle")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxis, ctRow)
-                ' The text is built after SetStyle, so the recorded entry holds the applied
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxis, ctRow)
+                ' The text is built after the style is set, so the recorded entry holds the applied
                 ' default look.
                 Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), ctRow.BuildString())
             End If
@@ -86,7 +86,7 @@ Partial Public MustInherit Class PivotTable
             ' Row Total Fixed
             If Not Me.Styles.Item("FixedRowHeaderStyleParent") Is Nothing Then
                 ctRowTotal = Me.Styles.Item("FixedRowHeaderStyleParent")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxisTotal, ctRowTotal)
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxisTotal, ctRowTotal)
                 ' add the fixed style parent
                 Me.PivotStyles.SetProperty("FixedRowHeaderStyleParent", GetType(String), ctRowTotal.BuildString())
             End If
@@ -94,14 +94,14 @@ Partial Public MustInherit Class PivotTable
             ' Column header fixed
             If Not Me.Styles.Item("FixedColumnHeaderStyle") Is Nothing Then
                 ctColumn = Me.Styles.Item("FixedColumnHeaderStyle")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxis, ctColumn)
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxis, ctColumn)
                 Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), ctColumn.BuildString())
             End If
 
             ' Column total fixed
             If Not Me.Styles.Item("FixedColumnHeaderStyleParent") Is Nothing Then
                 ctColumnTotal = Me.Styles.Item("FixedColumnHeaderStyleParent")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxisTotal, ctColumnTotal)
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxisTotal, ctColumnTotal)
                 ' add the fixed style parent
                 Me.PivotStyles.SetProperty("FixedColumnHeaderStyleParent", GetType(String), ctColumnTotal.BuildString())
             End If
@@ -109,14 +109,14 @@ Partial Public MustInherit Class PivotTable
             ' Data cells
             If Not Me.Styles.Item("DataStyle") Is Nothing Then
                 ctData = Me.Styles.Item("DataStyle")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_DataCells, ctData)
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_DataCells, ctData)
                 Me.PivotStyles.SetProperty("DataStyle", GetType(String), ctData.BuildString())
             End If
 
             ' Data summary cells
             If Not Me.Styles.Item("DataSumStyle") Is Nothing Then
                 ctDataSum = Me.Styles.Item("DataSumStyle")
-                Call SetStyle(MyPivotTableStyles, PivotTableStyles.Style_DataSum, ctDataSum)
+                Call SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_DataSum, ctDataSum)
                 Me.PivotStyles.SetProperty("DataSumStyle", GetType(String), ctDataSum.BuildString())
             End If
 

@@ -123,51 +123,6 @@ Namespace Win.OLAP
             End Get
         End Property
         ''' <summary>
-        ''' Only parameters whose ChangeEditor is New open the dialog. Every other editor returns
-        ''' False and leaves the parameter untouched.
-        ''' </summary>
-        Public Function ChangeValue(ByRef MyPivotParameter As PivotParameter) As Boolean Implements CS.IQueryPivot.ChangeValue, CS.IQuery.ChangeValue
-
-            If MyPivotParameter Is Nothing Then
-                Return False
-            End If
-
-            Select Case MyPivotParameter.ChangeEditor
-                Case PivotParameterAvailableEnum.[New]
-                    Dim MyValue As XLW.DialogParameterCurrentValue
-                    Dim MySaved As Boolean
-
-                    MyValue = New XLW.DialogParameterCurrentValue(MyPivotParameter, Me.QueryDataSource)
-
-                    ' Finally disposes the dialog on every path, including the early Return False
-                    ' and exceptions from Load or ShowDialog.
-                    Try
-                        MyValue.Font = Me.Font
-                        MyValue.Load()
-                        MyValue.ShowDialog(Me)
-
-                        ' The result depends on Save, not on how the dialog was closed. Value
-                        ' changes only when Save reports True.
-                        MySaved = MyValue.Save
-                        If Not MySaved Then
-                            Return False
-
-                        Else
-                            MyPivotParameter.Value = MyValue.SelectedValue
-
-                            Return True
-                        End If
-                    Finally
-                        If MyValue IsNot Nothing Then MyValue.Dispose()
-                    End Try
-
-                Case Else
-                    Return False
-
-            End Select
-        End Function
-
-        ''' <summary>
         ''' Does nothing here; overriding classes supply the work.
         ''' </summary>
         Public Overridable Sub ExecuteParameters() Implements CS.IQueryPivot.ExecuteParameters, CS.IQuery.ExecuteParameters

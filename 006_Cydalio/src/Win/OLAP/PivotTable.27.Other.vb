@@ -108,5 +108,42 @@ FINISH:
                 Return myResult
             End Get
         End Property
+' Moved out of PivotTable.27.vb: PivotMeasures as first written, for Excel and Summary usage modes reading a CurrentPivotAxis
+' and a CurrentPivotSummary that exist nowhere in this program; PivotTable.Gaps.vb reads the measures of PivotData.
+        Public ReadOnly Property PivotMeasures() As Cydalio.Olap.Data.PivotMeasures
+            Get
+                ' Only Excel and Summary modes expose measures. Every other mode, and a missing or
+                ' empty collection, returns Nothing rather than an empty collection, so callers
+                ' must test for Nothing.
+                Dim MyQueryUsageMode As Cydalio.Solutions.QueryUsageMode = Me.QueryUsageMode
+                Select Case MyQueryUsageMode
+                    Case Cydalio.Solutions.QueryUsageMode.Excel
+                        If CurrentPivotAxis Is Nothing Then
+                            Return Nothing
+                        End If
+                        If CurrentPivotAxis.PivotMeasures Is Nothing Then
+                            Return Nothing
+                        End If
+                        If CurrentPivotAxis.PivotMeasures.Count <= 0 Then
+                            Return Nothing
+                        End If
+                        Return CurrentPivotAxis.PivotMeasures
+                    Case Cydalio.Solutions.QueryUsageMode.Summary
+                        If CurrentPivotSummary Is Nothing Then
+                            Return Nothing
+                        End If
+                        If CurrentPivotSummary.PivotMeasures Is Nothing Then
+                            Return Nothing
+                        End If
+                        If CurrentPivotSummary.PivotMeasures.Count <= 0 Then
+                            Return Nothing
+                        End If
+                        Return CurrentPivotSummary.PivotMeasures
+                    Case Else
+                        Return Nothing
+                End Select
+            End Get
+        End Property
+
 End Class
 End Namespace

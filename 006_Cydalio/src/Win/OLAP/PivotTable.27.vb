@@ -35,41 +35,6 @@ Namespace Win.OLAP
             End Get
         End Property
 
-        Public ReadOnly Property PivotMeasures() As Cydalio.Olap.Data.PivotMeasures
-            Get
-                ' Only Excel and Summary modes expose measures. Every other mode, and a missing or
-                ' empty collection, returns Nothing rather than an empty collection, so callers
-                ' must test for Nothing.
-                Dim MyQueryUsageMode As Cydalio.Solutions.QueryUsageMode = Me.QueryUsageMode
-                Select Case MyQueryUsageMode
-                    Case Cydalio.Solutions.QueryUsageMode.Excel
-                        If CurrentPivotAxis Is Nothing Then
-                            Return Nothing
-                        End If
-                        If CurrentPivotAxis.PivotMeasures Is Nothing Then
-                            Return Nothing
-                        End If
-                        If CurrentPivotAxis.PivotMeasures.Count <= 0 Then
-                            Return Nothing
-                        End If
-                        Return CurrentPivotAxis.PivotMeasures
-                    Case Cydalio.Solutions.QueryUsageMode.Summary
-                        If CurrentPivotSummary Is Nothing Then
-                            Return Nothing
-                        End If
-                        If CurrentPivotSummary.PivotMeasures Is Nothing Then
-                            Return Nothing
-                        End If
-                        If CurrentPivotSummary.PivotMeasures.Count <= 0 Then
-                            Return Nothing
-                        End If
-                        Return CurrentPivotSummary.PivotMeasures
-                    Case Else
-                        Return Nothing
-                End Select
-            End Get
-        End Property
-
 #End Region
 
 #Region "Public Functions"
@@ -142,7 +107,7 @@ Namespace Win.OLAP
                 If MyParserBoolean Then
                     MyResult = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined
                 Else
-                    MyResult = PivotAxes.GetPivotAxisIndex(MyCurrentHierarchy)
+                    MyResult = ParserBuilder.IsItemPresent(MyCurrentHierarchy)
                 End If
             End If
             Return MyResult

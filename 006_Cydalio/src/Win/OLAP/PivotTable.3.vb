@@ -191,9 +191,9 @@ Namespace Win.OLAP
                 ' False. Otherwise the stored value waits for the next query.
                 If MyFound Then
                     If value Then
-                        MyFound = (Me.ParserBuilder.SelectAxis0.NonEmptyFunction Is Nothing)
+                        MyFound = (Me.ParserBuilder.ColumnParser.IsNullableAxis)
                     Else
-                        MyFound = (Not Me.ParserBuilder.SelectAxis0.NonEmptyFunction Is Nothing)
+                        MyFound = (Not Me.ParserBuilder.ColumnParser.IsNullableAxis)
                     End If
                 Else
                     MyFound = False
@@ -225,9 +225,8 @@ Namespace Win.OLAP
                     Exit Property
                 End If
 
-                ' The indent is recomputed before RefreshLayout so the redraw uses it.
-                Me.UpdateRowsIndent()
-                Me.RefreshLayout()
+                ' The results are drawn again with the new indent.
+                Me.DisplayResults(False)
             End Set
         End Property
 
@@ -248,12 +247,10 @@ Namespace Win.OLAP
                 Dim MyMdxCommand As String = CStr(Me.mvarParserBuilder)
                 Dim MyMandatory As Boolean = True
 
-                ' In Chart mode the value is only stored and no query is run.
-                If MyMandatory AndAlso Me.DisplayMode <> Cydalio.Olap.Data.PivotDisplayMode.Chart Then
-                    MyMandatory = (Me.ColumnsEmptyFunction Is Nothing)
-                    ' An active sparkline view forces a re-run even when ColumnsEmptyFunction is
-                    ' set.
-                    If Me.SparkLineViewType <> SparkLineViewType.None Then
+                If MyMandatory Then
+                    MyMandatory = Me.mvarParserBuilder.RowParser.IsNullableAxis
+                    ' Sparklines force a re-run even when the axis is already non-empty.
+                    If Me.SparklineInfos.Count > 0 Then
                         MyMandatory = True
                     End If
 

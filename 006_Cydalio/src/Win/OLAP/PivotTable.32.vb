@@ -58,9 +58,9 @@ Partial Public MustInherit Class PivotTable
 
     Public Property MeasureGroups() As Cydalio.Connectors.Olap.MeasureGroups
         Get
-            ' Built lazily from CurrentStorage, which must be a Level for the cast to succeed.
+            ' Built lazily, empty and without a level, until it is set.
             ' Setting Nothing makes the next read rebuild it.
-            If mvarMeasureGroups Is Nothing Then Me.mvarMeasureGroups = New Cydalio.Connectors.Olap.MeasureGroups(CType(Me.CurrentStorage, Cydalio.Connectors.Olap.Level))
+            If mvarMeasureGroups Is Nothing Then Me.mvarMeasureGroups = New Cydalio.Connectors.Olap.MeasureGroups(Nothing)
             Return mvarMeasureGroups
         End Get
         Set(ByVal value As Cydalio.Connectors.Olap.MeasureGroups)

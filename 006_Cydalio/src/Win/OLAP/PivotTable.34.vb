@@ -341,10 +341,6 @@ Namespace Win.OLAP
             Return DirectCast(rowCol, CalculatedRowCol).BuildString()
         End Function
 
-        Friend Shared Sub SaveTableSparklines(ByVal pivot As Object, ByVal query As Object)
-            DirectCast(pivot, PivotTable).SaveSparklines(DirectCast(query, Cydalio.Solutions.PivotQuery))
-        End Sub
-
         Friend Shared Function GetSparklinesNode(ByVal query As Object) As Object
             Return DirectCast(query, Cydalio.Solutions.PivotQuery).SparklinesNode
         End Function

@@ -239,9 +239,9 @@ Partial Public MustInherit Class PivotTable
 
                 .PivotProperties.SetProperty("UseGenerateInRows", GetType(Boolean), .ParserBuilder.RowParser.UseGenerateFunction)
 
-                ' Reset runs after the flag changes and before the query text is read, so the row
+                ' The axis is prepared again after the flag changes and before the query text is read, so the row
                 ' axis is rebuilt in the new mode before the MDX is built.
-                .ParserBuilder.RowParser.Reset(PivotAxisIndex.Rows, False)
+                .ParserBuilder.RowParser.PrepareMdx(PivotAxisIndex.Rows, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -298,7 +298,7 @@ Partial Public MustInherit Class PivotTable
                 .PivotProperties.SetProperty("UseGenerateInColumns", GetType(Boolean), .ParserBuilder.ColumnParser.UseGenerateFunction)
 
                 ' Same order as the row version: flag, saved setting, axis reset, then MDX.
-                .ParserBuilder.ColumnParser.Reset(PivotAxisIndex.Columns, False)
+                .ParserBuilder.ColumnParser.PrepareMdx(PivotAxisIndex.Columns, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 
@@ -359,7 +359,7 @@ Partial Public MustInherit Class PivotTable
 
                 ' Reset after the flag changes, so the rebuilt MDX reflects the new cross product
                 ' mode.
-                .ParserBuilder.RowParser.Reset(PivotAxisIndex.Rows, False)
+                .ParserBuilder.RowParser.PrepareMdx(PivotAxisIndex.Rows, False)
 
                 MyMDX = CStr(.mvarParserBuilder)
 

@@ -20,75 +20,6 @@ Namespace Win.OLAP
 
 #Region "Public Properties"
 
-        Public ReadOnly Property FixedRowCount As Integer
-            Get
-                If QueryUsageMode = QueryUsageMode.DataCenterView Then
-                    If DataPivot Is Nothing Then
-                        Return 0
-                    End If
-                    Select Case DisplayMode
-                        Case PivotDisplayMode.Tabular
-                            Return DataPivot.ColumnLevelCount
-                        Case PivotDisplayMode.Outline
-                            Return DataPivot.GetColumnLevelCount(True)
-                        Case PivotDisplayMode.Compact
-                            ' Compact mode takes the header rows plus one row, whatever the column
-                            ' levels are.
-                            Return FixedRowHeaderCount + 1
-                        Case Else
-                            Return 0
-                    End Select
-                Else
-                    If PivotData Is Nothing Then
-                        Return 0
-                    End If
-                    ' Axis 0 gives the column header rows. With 2 hierarchies and
-                    ' FixedRowHeaderCount 1, this returns 3. Without axis 0 it returns 0, not the
-                    ' header count.
-                    If PivotData.PivotAxes.Count > 0 Then
-                        Return PivotData.PivotAxes(0).PivotHierarchies.Count + FixedRowHeaderCount
-                    Else
-                        Return 0
-                    End If
-                End If
-            End Get
-        End Property
-
-        Public ReadOnly Property FixedColCount As Integer
-            Get
-                If QueryUsageMode = QueryUsageMode.DataCenterView Then
-                    If DataPivot Is Nothing Then
-                        Return 0
-                    End If
-                    Select Case DisplayMode
-                        Case PivotDisplayMode.Tabular
-                            Return DataPivot.RowLevelCount
-                        Case PivotDisplayMode.Outline
-                            Return DataPivot.GetRowLevelCount(True)
-                        Case PivotDisplayMode.Compact
-                            ' Compact mode places every row level beside the header columns, so
-                            ' both counts are added.
-                            Return DataPivot.RowLevelCount + FixedColumnHeaderCount
-                        Case Else
-                            ' Unknown display modes still keep the header columns, while
-                            ' FixedRowCount returns 0 for them.
-                            Return FixedColumnHeaderCount
-                    End Select
-                Else
-                    If PivotData Is Nothing Then
-                        Return 0
-                    End If
-                    ' Axis 1 gives the row header columns. Without it, only FixedColumnHeaderCount
-                    ' is returned, unlike FixedRowCount, which drops to 0.
-                    If PivotData.PivotAxes.Count > 1 Then
-                        Return PivotData.PivotAxes(1).PivotHierarchies.Count + FixedColumnHeaderCount
-                    Else
-                        Return FixedColumnHeaderCount
-                    End If
-                End If
-            End Get
-        End Property
-
         Public WriteOnly Property ShowMode As PivotShowMode
             Set(value As PivotShowMode)
                 ' The requested mode is prepared first. The collection is cloned and every
@@ -137,10 +68,10 @@ Namespace Win.OLAP
                 If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mPanel As Cydalio.Win.Controls.SmartPanel = CType(Me.Parent, Cydalio.Win.Controls.SmartPanel)
                     If mvarIsBusy Then
-                        mPanel.BusyText = "Panel is busy"
+                        mPanel.OperationText = "Panel is busy"
                     Else
                         ' An empty string clears the panel's busy text when the busy state ends.
-                        mPanel.BusyText = ""
+                        mPanel.OperationText = ""
                     End If
                 End If
             End Set
@@ -152,26 +83,6 @@ Namespace Win.OLAP
                     Return 0
                 Else
                     Return PivotMeasures.Count
-                End If
-            End Get
-        End Property
-
-        Public ReadOnly Property MeasureAxis() As PivotAxisIndex
-            Get
-                ' The measure axis comes from DataPivot in DataCenterView and from PivotData
-                ' otherwise. Without that pivot it is AxisIndexUndefined.
-                If QueryUsageMode = QueryUsageMode.DataCenterView Then
-                    If DataPivot Is Nothing Then
-                        Return PivotAxisIndex.AxisIndexUndefined
-                    Else
-                        Return DataPivot.AxisIndex
-                    End If
-                Else
-                    If PivotData Is Nothing Then
-                        Return PivotAxisIndex.AxisIndexUndefined
-                    Else
-                        Return PivotData.MeasureAxis
-                    End If
                 End If
             End Get
         End Property

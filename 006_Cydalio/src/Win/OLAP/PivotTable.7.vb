@@ -201,7 +201,7 @@ Partial   Public MustInherit Class PivotTable
 
                     mvarDataSource = MyFirstHistory.DataSource
                     If Not IsNothing(mvarPivotData) Then
-                        mvarPivotData = RefreshPivotData(mvarPivotData, Me.Cube, mvarPivotData.MyPivotTemplateId, True)
+                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     Else
 
 
@@ -281,7 +281,7 @@ Partial   Public MustInherit Class PivotTable
 
                     mvarDataSource = MyHistory.DataSource
                     If Not IsNothing(mvarPivotData) Then
-                        mvarPivotData = RefreshPivotData(mvarPivotData, Me.Cube, mvarPivotData.MyPivotTemplateId, True)
+                        mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     Else
 
 
@@ -321,7 +321,7 @@ Partial   Public MustInherit Class PivotTable
 
 
     ''' <summary>
-    ''' True as soon as any measure has a non-empty AutoBarColorTemplate. False when PivotMeasures
+    ''' True as soon as any measure has a data bar defined. False when PivotMeasures
     ''' is Nothing or empty, since Exit Property returns the default.
     ''' </summary>
     Public ReadOnly Property IsDataBarDefined() As Boolean
@@ -337,7 +337,7 @@ Partial   Public MustInherit Class PivotTable
 
 
             For Each MyPivotMeasure In MyPivotMeasures
-                Found = (MyPivotMeasure.AutoBarColorTemplate IsNot Nothing AndAlso MyPivotMeasure.AutoBarColorTemplate.Length > 0)
+                Found = MyPivotMeasure.IsDataBarDefined
                 If Found Then
                     MyValue = True
                     Exit For
@@ -349,7 +349,7 @@ Partial   Public MustInherit Class PivotTable
     End Property
 
     ''' <summary>
-    ''' Same rule as IsDataBarDefined, applied to AutoImageValueTemplate.
+    ''' Same rule as IsDataBarDefined, applied to the icon set formatting.
     ''' </summary>
     Public ReadOnly Property IsIconSetsDefined() As Boolean
         Get
@@ -364,7 +364,7 @@ Partial   Public MustInherit Class PivotTable
             If MyPivotMeasures.Count <= 0 Then Exit Property
 
             For Each MyPivotMeasure In MyPivotMeasures
-                Found = (MyPivotMeasure.AutoImageValueTemplate IsNot Nothing AndAlso MyPivotMeasure.AutoImageValueTemplate.Length > 0)
+                Found = MyPivotMeasure.IconSetFormattingDefined
                 If Found Then
                     MyValue = True
                     Exit For

@@ -47,7 +47,7 @@ Partial Public MustInherit Class PivotTable
                         mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
-                            mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
                         Else
                             ' This runs before the builder is replaced, so the new PivotData uses
                             ' the MDX of the builder that was current before this step.
@@ -102,7 +102,7 @@ Partial Public MustInherit Class PivotTable
                         mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
-                            mvarPivotData = mvarPivotData.Refresh(Cube, mvarPivotData.DataSourceInfo, True)
+                            mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
                         Else
                             mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
                         End If
@@ -145,7 +145,7 @@ Partial Public MustInherit Class PivotTable
 
         Try
             For wIndex = 0 To wArr.Count - 1
-                History.Remove(CType(wArr.Item(wIndex), Cydalio.Olap.Data.PivotHistory))
+                PivotHistories.Remove(CType(wArr.Item(wIndex), Cydalio.Olap.Data.PivotHistory))
             Next
         Catch ex As Exception
         End Try

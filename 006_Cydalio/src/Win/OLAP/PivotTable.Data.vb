@@ -79,7 +79,7 @@ Namespace Win.OLAP
                 If Me.GetType Is GetType(SmartPanel) OrElse me.Parent Is Nothing Then
                     Return "PowerPanels"
                 Else
-                    Return CType(Me.Parent, Win.Controls.SmartPanel).ObjectName
+                    Return CType(Me.Parent, Win.Controls.SmartPanel).Name
                 End If
             End Get
         End Property
@@ -92,12 +92,12 @@ Namespace Win.OLAP
                 If Not Me.Parent Is Nothing Then
                     ' This implicit conversion also requires the parent to be a SmartPanel.
                     MySmartPanel = Me.Parent
-                    HasGroup = MySmartPanel.VSGroup.Groups.Count > 0
+                    HasGroup = MySmartPanel.CPHeaders.Count > 0
                     If HasGroup Then
-                        ' Only the first group's key is used as the caption.
-                        MyImageKey = IIf(String.IsNullOrEmpty(MySmartPanel.VSGroup.Groups(0).Key), False, True)
+                        ' Only the first header's text is used as the caption.
+                        MyImageKey = IIf(String.IsNullOrEmpty(CStr(MySmartPanel.CPHeaders(0).Text)), False, True)
                         If MyImageKey Then
-                            Return MySmartPanel.VSGroup.Groups(0).Key
+                            Return CStr(MySmartPanel.CPHeaders(0).Text)
                         End If
                     End If
                 End If
@@ -185,10 +185,10 @@ Namespace Win.OLAP
                 ' a different value set first.
                 If Not mvarColorSchema.Equals(MyValue) Then
                     mvarColorSchema = MyValue
-                    ' The theme is applied before the backgrounds are defined each time the value
+                    ' The theme is set before it is adjusted to the grid each time the value
                     ' changes.
-                    Me.ApplyColorSchema(Me)
-                    Me.DefineBackgrounds(Me)
+                    GridCommon.SetColorSchema(Me, Me)
+                    GridCommon.AdjustColorSchema(Me, Me)
                 End If
             End Set
         End Property

@@ -36,10 +36,6 @@ Namespace Win.OLAP
                 Return True
             End If
 
-            If Me.PivotQuery Is Nothing Then
-                Return True
-            End If
-
             MyHierarchy = Nothing
             mIndex = PivotAxisIndex.None
 
@@ -96,7 +92,7 @@ Namespace Win.OLAP
                         ' Unlike the single-hierarchy path below, a hierarchy that sits on the
                         ' filter axis also counts as present here.
                         For Each MyItem In MySet.Heirarchies
-                            mIndex = Me.PivotQuery.GetAxisIndex(MyItem)
+                            mIndex = Me.ParserBuilder.IsItemPresent(MyItem)
                             If mIndex <> PivotAxisIndex.None Then
                                 Return True
                             End If
@@ -123,7 +119,7 @@ Namespace Win.OLAP
                 Return True
             End If
 
-            mIndex = Me.PivotQuery.GetAxisIndex(MyHierarchy)
+            mIndex = Me.ParserBuilder.IsItemPresent(MyHierarchy)
 
             If mIndex = PivotAxisIndex.None Then
                 Return False

@@ -64,40 +64,6 @@ Partial Public MustInherit Class PivotTable
     End Property
 
 
-    ''' <summary>
-    ''' Returns Nothing when there is no QueryToolBar or the mode is not Report, Chart or Pivot,
-    ''' because the getter then ends without a Return.
-    ''' </summary>
-    Public ReadOnly Property PivotCommand() As Cydalio.Olap.Data.IPivotCommand Implements Cydalio.Solutions.IQueryPivot.Query
-        Get
-            Dim HasCommand As Boolean
-            If QueryToolBar IsNot Nothing Then
-                Select Case QueryToolBar.QueryUsageMode
-                    Case Cydalio.Solutions.QueryUsageMode.Report
-                        HasCommand = (Me.ReportQuery IsNot Nothing)
-                        If HasCommand Then
-                            Return ReportQuery
-                        Else
-                            Return Nothing
-                        End If
-
-                    Case Cydalio.Solutions.QueryUsageMode.Chart
-                        HasCommand = (Me.ChartQuery IsNot Nothing)
-                        If HasCommand Then
-                            Return ChartQuery
-                        Else
-                            Return Nothing
-                        End If
-
-                    ' Pivot mode hands back PivotQuery as it is, so callers still get Nothing when
-                    ' no pivot query exists.
-                    Case Cydalio.Solutions.QueryUsageMode.Pivot
-                        Return PivotQuery
-                End Select
-            End If
-        End Get
-    End Property
-
 #End Region
 #End Region
 End Class

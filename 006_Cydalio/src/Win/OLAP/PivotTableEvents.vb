@@ -106,5 +106,7 @@ Public Enum PivotTableEvents
     BeginExportPdf
     ExtendGraph
     EndUpdate
+    LayoutChanged
+    ResumeHistory
 End Enum
 End Namespace

@@ -1,0 +1,116 @@
+Imports Cydalio.Olap.Data
+
+Namespace Win.OLAP
+    ' Members of PivotTable that its callers use and that the first commit holds only in a form
+    ' written for another design (see PivotTable.6.Other.vb): here as the build reads them.
+    Partial Public MustInherit Class PivotTable
+
+        ' The column header rows: one row for each hierarchy on axis 0.
+        Public ReadOnly Property FixedRowCount As Integer
+            Get
+                If PivotData Is Nothing OrElse PivotData.PivotAxes.Count = 0 Then Return 0
+                Return PivotData.PivotAxes(0).PivotHierarchies.Count
+            End Get
+        End Property
+
+        ' The row header columns: one column for each hierarchy on axis 1.
+        Public ReadOnly Property FixedColCount As Integer
+            Get
+                If PivotData Is Nothing OrElse PivotData.PivotAxes.Count < 2 Then Return 0
+                Return PivotData.PivotAxes(1).PivotHierarchies.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property MeasureAxis() As PivotAxisIndex
+            Get
+                If PivotData Is Nothing Then Return PivotAxisIndex.AxisIndexUndefined
+                Return PivotData.MeasureAxis
+            End Get
+        End Property
+
+        ' The data rows and columns of the result, as PivotData counts them.
+        Public ReadOnly Property RowCount() As Integer
+            Get
+                If PivotData Is Nothing Then Return 0
+                Return PivotData.RowCount
+            End Get
+        End Property
+
+        Public ReadOnly Property ColumnCount() As Integer
+            Get
+                If PivotData Is Nothing Then Return 0
+                Return PivotData.ColumnCount
+            End Get
+        End Property
+
+        ' The measures of the result, as PivotData holds them.
+        Public ReadOnly Property PivotMeasures() As Cydalio.Olap.Data.PivotMeasures
+            Get
+                If PivotData Is Nothing Then Return Nothing
+                Return PivotData.PivotMeasures
+            End Get
+        End Property
+
+        ' The graphs drawn from this table are closed when the table has none left to redraw.
+        Protected Sub CloseGraph()
+            Me.PivotGraphs.Clear()
+        End Sub
+
+        Protected Sub CloseGraph3D()
+            Me.PivotGraphs3D.Clear()
+        End Sub
+
+        ' Events other than the graph ones reach the form only while this is on.
+        Public Property EnableEvents As Boolean = True
+
+        ' Column header images sit on the left of the caption when set; kept with the table's
+        ' other properties.
+        Public Property ImagesOnLeft As Boolean
+            Get
+                Dim MyProp As PivotProperty = Me.PivotProperties("ImagesOnLeft")
+                Return MyProp IsNot Nothing AndAlso MyProp.Value() IsNot Nothing AndAlso CBool(MyProp.Value())
+            End Get
+            Set(ByVal MyValue As Boolean)
+                Me.PivotProperties.SetProperty("ImagesOnLeft", GetType(Boolean), MyValue)
+            End Set
+        End Property
+
+        ' The form keeps its display mode commands in step with the table through this event.
+        Protected Sub UpdateDisplayModeCommands(ByVal MyMode As PivotDisplayMode)
+            Me.OnPropertyChanged(Me, PivotTableEvents.DisplayModeChanged, MyMode)
+        End Sub
+
+        ' The measures laid out along the columns, and along the rows.
+        Protected ReadOnly Property ValueFieldCount As Integer
+            Get
+                Return If(Me.MeasureAxis = PivotAxisIndex.AxisIndexColumn, Me.MeasureCount, 0)
+            End Get
+        End Property
+
+        Protected ReadOnly Property RowValueCount As Integer
+            Get
+                Return If(Me.MeasureAxis = PivotAxisIndex.AxisIndexRow, Me.MeasureCount, 0)
+            End Get
+        End Property
+
+        ' The current value of a parameter, asked of the user; True when the dialog is confirmed.
+        Public Function ChangeValue(ByRef MyPivotParameter As Cydalio.Solutions.PivotParameter) As Boolean Implements Cydalio.Solutions.IQueryPivot.ChangeValue, Cydalio.Solutions.IQuery.ChangeValue
+            If MyPivotParameter Is Nothing Then Return False
+            Using MyDialog As New Cydalio.Win.OLAP.Source.DialogParameterCurrentValue(MyPivotParameter, Me.ColorSchema)
+                MyDialog.Font = Me.Font
+                MyDialog.ShowDialog(Me)
+                If Not MyDialog.DialogOk Then Return False
+                MyPivotParameter.CurrentValue = MyDialog.CurrentValue
+                Return True
+            End Using
+        End Function
+
+        ' The MDX command behind the table: its pivot data holds the query's clauses.
+        Public ReadOnly Property PivotCommand() As Cydalio.Olap.Data.IPivotCommand Implements Cydalio.Solutions.IQueryPivot.Query
+            Get
+                Return Me.PivotData
+            End Get
+        End Property
+
+    End Class
+End Namespace
