@@ -365,13 +365,6 @@ Namespace C1.Win.C1Chart
         Cross
     End Enum
 
-    Public Enum VisualEffectsStyle
-        LightStyle
-        ShadowStyle
-        EdgeStyle
-        ColorOptions
-    End Enum
-
     Public Class Margins
         Public Property Top As Integer
         Public Property Bottom As Integer
@@ -416,6 +409,12 @@ Namespace C1.Win.C1Chart
         Public Property Visible As Boolean = True
         Public Property Compass As CompassEnum = CompassEnum.North
         Public ReadOnly Property Style As New Style()
+        Public Property Alignment As StringAlignment = StringAlignment.Center
+        Friend ReadOnly Property TextFlags As TextFormatFlags
+            Get
+                Return If(Alignment = StringAlignment.Near, TextFormatFlags.Left, If(Alignment = StringAlignment.Far, TextFormatFlags.Right, TextFormatFlags.HorizontalCenter))
+            End Get
+        End Property
         Public Property Title As String
             Get
                 Return Text
@@ -633,6 +632,11 @@ Namespace C1.Win.C1Chart
         Public Property Saturation As Integer
         Public Property HueShift As Integer
         Public Property Brightness As Integer
+        Public Property Contrast As Single
+        Public Property Strength As Single
+        Public Property Height As Single
+        Public Property Depth As Single
+        Public Property Softness As Single
     End Class
 
     ''' <summary>A set of visual effects (a preset of the chart, a style of its effects list).</summary>
@@ -642,11 +646,28 @@ Namespace C1.Win.C1Chart
         Public Property Opacity As Double = 1
         Public Property Angle As Double
         Public ReadOnly Property Shape As New VisualEffectPart()
-        Public ReadOnly Property Shadow As New VisualEffectPart()
+        Public ReadOnly Property Shadow As VisualEffectPart = New VisualEffectsStyle.ShadowStyle()
         Public ReadOnly Property Outline As New VisualEffectPart()
-        Public ReadOnly Property Light As New VisualEffectPart()
-        Public ReadOnly Property Edge As New VisualEffectPart()
-        Public ReadOnly Property Colors As New VisualEffectPart()
+        Public ReadOnly Property Light As VisualEffectPart = New VisualEffectsStyle.LightStyle()
+        Public ReadOnly Property Edge As VisualEffectPart = New VisualEffectsStyle.EdgeStyle()
+        Public ReadOnly Property Colors As VisualEffectPart = New VisualEffectsStyle.ColorOptions()
+    End Class
+
+    ''' <summary>One style of a chart's visual effects, with its colour, edge, light and shadow parts.</summary>
+    Public Class VisualEffectsStyle
+        Inherits VisualEffectsPreset
+        Public Class ColorOptions
+            Inherits VisualEffectPart
+        End Class
+        Public Class EdgeStyle
+            Inherits VisualEffectPart
+        End Class
+        Public Class LightStyle
+            Inherits VisualEffectPart
+        End Class
+        Public Class ShadowStyle
+            Inherits VisualEffectPart
+        End Class
     End Class
 
     Public Class ChartVisualEffectsData
@@ -986,20 +1007,16 @@ Namespace C1.Win.C1Chart
 
     Public Class VisualEffectsItem
         Public Property Enabled As Boolean
+        Public Property Brightness As Single
+        Public ReadOnly Property Shadow As New VisualEffectPart()
+        Public ReadOnly Property Lighting As New VisualEffectPart()
+        Public ReadOnly Property Gradient As New VisualEffectPart()
+        Public ReadOnly Property Bevel As New VisualEffectPart()
     End Class
 
     Public Class VisualEffects
-        Public ReadOnly Property Items As New Dictionary(Of VisualEffectsStyle, VisualEffectsItem)
-        Public ReadOnly Property Styles As New List(Of VisualEffectsPreset) From {New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset(), New VisualEffectsPreset()}
-        Public Sub New()
-            For Each v As VisualEffectsStyle In [Enum].GetValues(GetType(VisualEffectsStyle))
-                Items(v) = New VisualEffectsItem()
-            Next
-        End Sub
-    End Class
-
-    Public Class PropBag
-        Inherits Dictionary(Of String, Object)
+        Public ReadOnly Property Items As New List(Of VisualEffectsItem) From {New VisualEffectsItem(), New VisualEffectsItem(), New VisualEffectsItem(), New VisualEffectsItem()}
+        Public ReadOnly Property Styles As New List(Of VisualEffectsStyle) From {New VisualEffectsStyle(), New VisualEffectsStyle(), New VisualEffectsStyle(), New VisualEffectsStyle()}
     End Class
 
     ''' <summary>The chart control. Draws title, legend, axes and the visible groups' series.</summary>
@@ -1016,7 +1033,8 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property VisualEffects As New VisualEffects()
         Public ReadOnly Property VisualEffectsData As New ChartVisualEffectsData()
         Public ReadOnly Property Style As New Style()
-        Public ReadOnly Property PropBag As New PropBag()
+        ''' <summary>The chart's saved layout, as the designer's resources hold it (kept, not read).</summary>
+        Public Property PropBag As String
         Public Property ColorGeneration As ColorGeneration
         Public Property ToolTip As ToolTip
 
@@ -1103,12 +1121,12 @@ Namespace C1.Win.C1Chart
             If Header.Visible AndAlso Header.Text <> "" Then
                 Dim h = CInt(g.MeasureString(Header.Text, Header.Style.Font).Height) + 4
                 mHeaderRect = New Rectangle(area.Left, area.Top, area.Width, h)
-                TextRenderer.DrawText(g, Header.Text, Header.Style.Font, mHeaderRect, Header.Style.ForeColor, TextFormatFlags.HorizontalCenter)
+                TextRenderer.DrawText(g, Header.Text, Header.Style.Font, mHeaderRect, Header.Style.ForeColor, Header.TextFlags)
                 area = Rectangle.FromLTRB(area.Left, area.Top + h, area.Right, area.Bottom)
             End If
             If Footer.Visible AndAlso Footer.Text <> "" Then
                 Dim h = CInt(g.MeasureString(Footer.Text, Footer.Style.Font).Height) + 4
-                TextRenderer.DrawText(g, Footer.Text, Footer.Style.Font, New Rectangle(area.Left, area.Bottom - h, area.Width, h), Footer.Style.ForeColor, TextFormatFlags.HorizontalCenter)
+                TextRenderer.DrawText(g, Footer.Text, Footer.Style.Font, New Rectangle(area.Left, area.Bottom - h, area.Width, h), Footer.Style.ForeColor, Footer.TextFlags)
                 area = Rectangle.FromLTRB(area.Left, area.Top, area.Right, area.Bottom - h)
             End If
             Dim groups = ChartGroups.ChartGroupsCollection.Where(Function(gr) gr.Visible AndAlso gr.ChartData.SeriesList.Count > 0).ToList()

@@ -926,6 +926,14 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
+        Friend mIsSubtotal As Boolean
+        ''' <summary>True for a total row that Subtotal inserted.</summary>
+        Public ReadOnly Property IsSubtotal As Boolean
+            Get
+                Return mIsSubtotal
+            End Get
+        End Property
+
         Public ReadOnly Property Node As Node
             Get
                 Return If(mIsNode, New Node(Me), Nothing)
@@ -2112,6 +2120,7 @@ Namespace C1.Win.C1FlexGrid
                 Dim at = If(SubtotalPosition = SubtotalPositionEnum.AboveData, first, r)
                 Dim node = Rows.Insert(at)
                 node.mIsNode = True
+                node.mIsSubtotal = True
                 node.mLevel = level
                 node.Cells(groupFrom) = If(caption Is Nothing, key, String.Format(caption, key))
                 node.Cells(totalOn) = AggregateOf(aggregate, values)

@@ -390,6 +390,16 @@ Namespace C1.Win.C1InputPanel
         Public Event Selected As EventHandler
         Friend OwnerCombo As InputComboBox
         Public Property ImageIndex As Integer = -1
+        Private mValue As Object
+        ''' <summary>What the option stands for; an option given only a text stands for its text.</summary>
+        Public Property Value As Object
+            Get
+                Return If(mValue, Text)
+            End Get
+            Set(value As Object)
+                mValue = value
+            End Set
+        End Property
         Public Sub New()
             MyBase.New(New Label())
         End Sub
@@ -574,6 +584,15 @@ Namespace C1.Win.C1InputPanel
         Public Sub PerformClick()
             OnClick(EventArgs.Empty)
         End Sub
+        ''' <summary>The colour a colour button shows: its face is painted in it.</summary>
+        Public Property Color As Color
+            Get
+                Return Control.BackColor
+            End Get
+            Set(value As Color)
+                Control.BackColor = value
+            End Set
+        End Property
     End Class
 
     ''' <summary>A button with a list of options dropped below it.</summary>

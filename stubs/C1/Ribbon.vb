@@ -110,6 +110,10 @@ Namespace C1.Win.C1Ribbon
             MyBase.Add(item)
             Return Count - 1
         End Function
+        ''' <summary>Adds a plain entry showing text (a combo box's list of values).</summary>
+        Public Shadows Function Add(text As String) As Integer
+            Return Add(New RibbonButton(text))
+        End Function
         Public Sub AddRange(items As RibbonItem())
             For Each it In items
                 MyBase.Add(it)
@@ -397,6 +401,7 @@ Namespace C1.Win.C1Ribbon
             Me.Text = text
         End Sub
         Public Property CanDepress As Boolean = True
+        Public Property Description As String
     End Class
 
     Public Class RibbonCheckBox
@@ -667,8 +672,58 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonButton
     End Class
 
+    ''' <summary>A list of picture items: the list drops down at the item size, VisibleItems rows high before it scrolls.</summary>
     Public Class RibbonGallery
         Inherits RibbonMenu
+        Private mItemSize As Size = Size.Empty
+        Private mVisibleItems As Integer
+        Public Sub New()
+            AddHandler DropDown.Opening, Sub(s, e) ApplySizes()
+        End Sub
+        Private ReadOnly Property DropDown As ToolStripDropDown
+            Get
+                Return DirectCast(StripItem, ToolStripDropDownItem).DropDown
+            End Get
+        End Property
+        Public Property ItemSize As Size
+            Get
+                Return mItemSize
+            End Get
+            Set(value As Size)
+                mItemSize = value
+                ApplySizes()
+            End Set
+        End Property
+        Public Property VisibleItems As Integer
+            Get
+                Return mVisibleItems
+            End Get
+            Set(value As Integer)
+                mVisibleItems = value
+                ApplySizes()
+            End Set
+        End Property
+        ''' <summary>The size of the gallery on its ribbon group.</summary>
+        Public Property Size As Size
+            Get
+                Return StripItem.Size
+            End Get
+            Set(value As Size)
+                StripItem.AutoSize = False
+                StripItem.Size = value
+            End Set
+        End Property
+        Private Sub ApplySizes()
+            If Not mItemSize.IsEmpty Then
+                For Each it In Items
+                    If it?.StripItem Is Nothing Then Continue For
+                    it.StripItem.AutoSize = False
+                    it.StripItem.Size = mItemSize
+                Next
+            End If
+            Dim rowHeight = If(mItemSize.IsEmpty, 22, mItemSize.Height)
+            DropDown.MaximumSize = If(mVisibleItems > 0, New Size(0, mVisibleItems * rowHeight + 4), Size.Empty)
+        End Sub
     End Class
 
     ''' <summary>Holds one item inside a list (combo box or pane).</summary>
