@@ -375,5 +375,14 @@ Public Class ReportViewerSource
         End Set
     End Property
 
+    ''' <summary>
+    ''' The title of the report shown: the name of its catalog item, the last part of its path.
+    ''' </summary>
+    Public ReadOnly Property CurrentReportTitle() As String
+        Get
+            Return Me.mvarPath.Substring(Me.mvarPath.LastIndexOf("/"c) + 1)
+        End Get
+    End Property
+
 
 End Class
