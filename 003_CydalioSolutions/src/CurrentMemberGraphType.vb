@@ -17,5 +17,8 @@ Public Enum CurrentMemberGraphType
     RankTrend
     ActualValues
     TrendValues
+    MultipleDataSerie
+    Percent
+    Percentage = Percent
 
 End Enum

@@ -10,6 +10,7 @@ Public Class PivotGraphSeries
     Public Color As Color = Color.Empty
     Public Color2 As Color = Color.Empty
     Public SymbolColor As Color = Color.Empty
+    Public Outline As Color = Color.Empty
     Public FillType As Integer
     Public GradientStyle As Integer
     Public HatchStyle As Integer
@@ -28,7 +29,7 @@ Public Class PivotGraphSeries
 
     Public Function BuildString() As String
         Return "Index:" & Index & ";Display:" & Display & ";Color:" & Color.ToArgb & ";Color2:" & Color2.ToArgb & _
-            ";SymbolColor:" & SymbolColor.ToArgb & ";FillType:" & FillType & ";GradientStyle:" & GradientStyle & _
+            ";SymbolColor:" & SymbolColor.ToArgb & ";Outline:" & Outline.ToArgb & ";FillType:" & FillType & ";GradientStyle:" & GradientStyle & _
             ";HatchStyle:" & HatchStyle & ";LinePattern:" & LinePattern & ";Thickness:" & Thickness & _
             ";MarkerStyle:" & MarkerStyle & ";Size:" & Size & ";"
     End Function
@@ -44,6 +45,7 @@ Public Class PivotGraphSeries
                 Case "Color" : Color = Color.FromArgb(MyValue)
                 Case "Color2" : Color2 = Color.FromArgb(MyValue)
                 Case "SymbolColor" : SymbolColor = Color.FromArgb(MyValue)
+                Case "Outline" : Outline = Color.FromArgb(MyValue)
                 Case "FillType" : FillType = MyValue
                 Case "GradientStyle" : GradientStyle = MyValue
                 Case "HatchStyle" : HatchStyle = MyValue
