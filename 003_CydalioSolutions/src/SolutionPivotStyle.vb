@@ -17,7 +17,7 @@ Public Class SolutionPivotStyle
   ''' <summary>
   ''' The pivot style kept in Solutions.Cydalio, read from its element of the file.
   ''' </summary>
-  Friend Sub New(ByVal MyParent As SolutionClient, ByVal MyRootNode As XmlNode)
+  Public Sub New(ByVal MyParent As SolutionClient, ByVal MyRootNode As XmlNode)
     Me.New(MyParent)
     mvarRootNode = MyRootNode
     InitialiseDocument()
