@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
                 If Not (MyObjects Is Nothing) AndAlso MyObjects.Count > 0 Then
                     Dim mySolutionFile As Solutions.SolutionFile
                     For Each mySolutionFile In MyObjects
-                        Dim MyIsSourceFile As Boolean = mySolutionFile.GetIsSourceFile()
+                        Dim MyIsSourceFile As Boolean = mySolutionFile.CanOpen
                         If MyIsSourceFile Then
                             ' Files already open are not executed again, so startup does not
                             ' duplicate a window.

@@ -147,12 +147,12 @@ Partial Public Class PowerPanels
                         Continue For
                     End If
                     ' Documents without a solution never match.
-                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing
+                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing
                     If MyFoundSolution Then
-                        MySolFile = CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution, SolutionFile)
+                        MySolFile = CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile)
                         ' A folder counts as open when any document's solution file shares its
-                        ' FullDirectory.
-                        MyFoundSolution = MySolFile.FullDirectory = MySolutionFolder.FullDirectory
+                        ' folder (its Location).
+                        MyFoundSolution = MySolFile.Location = MySolutionFolder.DisplayLocation
                         If MyFoundSolution Then
                             Exit For
                         End If
@@ -182,10 +182,10 @@ Partial Public Class PowerPanels
                     If MyTypeValue Is Nothing Then
                         Continue For
                     End If
-                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing
+                    MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing
                     If MyFoundSolution Then
-                        ' Files are matched by Directory, not by file name.
-                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution.Directory = MySolutionFile.Directory
+                        ' Files are matched by folder (Location), not by file name.
+                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.Location = MySolutionFile.Location
                         If MyFoundSolution Then
                             ' Selecting the matching tab is a side effect: a True result leaves
                             ' that document active in the tab control.
@@ -202,7 +202,7 @@ Partial Public Class PowerPanels
     End Function
 
     ''' <summary>
-    ''' Removes only the first tab whose solution file has the same Directory; other matches stay
+    ''' Removes only the first tab whose solution file has the same folder (Location); other matches stay
     ''' open.
     ''' </summary>
     Friend Sub OnCloseDocument(ByRef MySolutionFile As SolutionFile) Implements ISolutionClientObjects.OnCloseDocument
@@ -211,8 +211,8 @@ Partial Public Class PowerPanels
         If DockingTabFill.TabPages.Count > 0 Then
             If Not DockingTabFill.SelectedTab Is Nothing Then
                 For Each MyTabPage In DockingTabFill.TabPages
-                    If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution.GetType Is GetType(SolutionFile) Then
-                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).CurrentSolution, SolutionFile).Directory = MySolutionFile.Directory Then
+                    If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.GetType Is GetType(SolutionFile) Then
+                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile).Location = MySolutionFile.Location Then
                             MyFoundDocument = True
                             Exit For
                         End If

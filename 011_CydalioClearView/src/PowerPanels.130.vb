@@ -37,7 +37,7 @@ Partial Public Class PowerPanels
     End Sub
 
     Friend Sub Addfolder(ByVal MySolutionFolder As SolutionFolder)
-        Me.SolutionSource.LoadSolution(MySolutionFolder)
+        Me.SolutionSource.AddFolder(MySolutionFolder)
     End Sub
 
     ''' <summary>
@@ -106,7 +106,7 @@ Partial Public Class PowerPanels
                     Dim MySolutionFile As SolutionFile = Nothing
                     ' The file always goes into the first solution, so at least one must be
                     ' loaded.
-                    MySolutionFile = CType(Me.SolutionClient.Solutions(0).Add(MyOpenFileDialog.FileName), SolutionFile)
+                    MySolutionFile = CType(Me.SolutionClient.Solutions(0).GetExternalSolutionFile(MyOpenFileDialog.FileName), SolutionFile)
                     If MySolutionFile IsNot Nothing Then
                         CType(Me.SolutionSource, SolutionSource).ExecuteExternalReport(MySolutionFile)
                     End If

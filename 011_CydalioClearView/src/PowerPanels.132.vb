@@ -23,17 +23,10 @@ Partial Public Class PowerPanels
 
         Dim objDocument As Cydalio.Solutions.IQueryHistory = Nothing
 
-        ' The first non-null source wins, in the order Segmentation, TVAM, KPI, so only one
-        ' history is navigated even when several are loaded.
+        ' The active pivot table keeps the query history that is navigated.
         Select Case True
-            Case Me.SegmentationManager IsNot Nothing
-                'Segmentation Analysis History
-                objDocument = CType(Me.SegmentationManager, Cydalio.Solutions.IQueryHistory)
-            Case Me.TVAMColorCoding IsNot Nothing
-                'TVAM History
-                objDocument = CType(Me.TVAMColorCoding, Cydalio.Solutions.IQueryHistory)
-            Case Me.KPIBenchmarking IsNot Nothing
-                objDocument = CType(Me.KPIBenchmarking, Cydalio.Solutions.IQueryHistory)
+            Case Me.PivotTable IsNot Nothing
+                objDocument = CType(Me.PivotTable, Cydalio.Solutions.IQueryHistory)
         End Select
 
         If objDocument IsNot Nothing Then
@@ -79,17 +72,11 @@ Partial Public Class PowerPanels
 
         Dim objDocument As Cydalio.Solutions.IQueryHistory = Nothing
 
-        ' Same priority order as OnHistoryClick, so the enabled buttons match the history that a
+        ' The same history as OnHistoryClick, so the enabled buttons match the history that a
         ' click would navigate.
         Select Case True
-            Case Me.SegmentationManager IsNot Nothing
-                'Segmentation Analysis History
-                objDocument = CType(Me.SegmentationManager, Cydalio.Solutions.IQueryHistory)
-            Case Me.TVAMColorCoding IsNot Nothing
-                'TVAM History
-                objDocument = CType(Me.TVAMColorCoding, Cydalio.Solutions.IQueryHistory)
-            Case Me.KPIBenchmarking IsNot Nothing
-                objDocument = CType(Me.KPIBenchmarking, Cydalio.Solutions.IQueryHistory)
+            Case Me.PivotTable IsNot Nothing
+                objDocument = CType(Me.PivotTable, Cydalio.Solutions.IQueryHistory)
         End Select
 
         If objDocument IsNot Nothing Then
@@ -201,22 +188,18 @@ Partial Public Class PowerPanels
                     If Me.ConditionalExplorer IsNot Nothing Then Me.ConditionalExplorer.AdjustColorSchema()
 
                     If Me.PivotGraph IsNot Nothing Then
-                        Me.PivotGraph.ChartStyle = Cydalio.Win.Charts.ChartStyleDictionnary.GetChartStyle(MyValue)
+                        Me.PivotGraph.ColorSchema = MyValue
                         Me.PivotGraph.Refresh()
                     End If
 
-                    If Me.SegmentationExplorer IsNot Nothing Then Me.SegmentationExplorer.RefreshColors()
+                    If Me.SegmentationExplorer IsNot Nothing Then Me.SegmentationExplorer.ColorSchema = MyValue
                     ' Components given Me.ColorSchema receive the mapped value, and those given
                     ' MyValue receive the requested one. With Custom, the first group gets
                     ' Office2007Blue and the second gets Custom.
                     If Me.DistributionExplorer IsNot Nothing Then Me.DistributionExplorer.ColorSchema = Me.ColorSchema
-                    If m_StatusPanel IsNot Nothing Then m_StatusPanel.ColorSchema = Me.ColorSchema
                     If DCStartPage IsNot Nothing Then DCStartPage.ColorSchema = MyValue
-                    If m_KPIBrowser IsNot Nothing Then m_KPIBrowser.ColorSchema = Me.ColorSchema
-                    If m_FunctionsExplorer IsNot Nothing Then m_FunctionsExplorer.RefreshColors()
-                    If ReportServersSource IsNot Nothing Then ReportServersSource.ColorSchema = MyValue
+                    If ReportServersSource IsNot Nothing Then ReportServersSource.AdjustColorSchema()
                     If SolutionsSource IsNot Nothing Then SolutionsSource.ColorSchema = MyValue
-                    If m_DataSourceExplorer IsNot Nothing Then m_DataSourceExplorer.ColorSchema = MyValue
 
                     ' ToolStripManager.Renderer is process-wide and affects every ToolStrip that
                     ' uses the manager render mode, including those on other forms. Custom falls

@@ -205,6 +205,6 @@ Partial Public Class PowerPanels
         End If
         ' The sheet gets a clone, not the stored builder, so the copied selection stays in the tag
         ' and can be pasted again.
-        mySheet.OnPasteMembers(CType(cl.Tag, Cydalio.OlapParser.ParserBuilder).Clone())
+        mySheet.OnPasteMembers(CType(cl.Tag, Cydalio.OlapParser.ParserBuilder).Clone(False))
     End Sub
 End Class

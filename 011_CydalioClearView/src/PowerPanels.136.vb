@@ -168,19 +168,6 @@ Partial Public Class PowerPanels
 
 #End Region
 
-    Private Sub OnRBSnapShotNewWindow(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim objPage As IBaseDocument
-        objPage = Me.CurrentDocument
-        If objPage Is Nothing Then Return
-
-        ' The page is marked saved before the close below, so the close sees it as not dirty.
-        objPage.IsDirty = False
-        'Sequence Needed: Close then Save.. Because once file is closed snapshot will disappear and will
-        'not be added to the latest tree items
-        ClosePageToLatestNode(objPage)
-        SaveHistory(True, objPage, True)
-    End Sub
-
 #Region "Edit Ribbon"
     Private Sub OnRSBConnectToCube(ByVal MySender As Object, ByVal e As System.EventArgs)
 

@@ -40,10 +40,9 @@ Partial Public Class PowerPanels
                         Response = About.ShowDialog()
                     End Using
                     If Response Then
-                        CustomConfiguration.EnableTelerikAutomation(Me.mvarLicense, Not CustomConfiguration.RegistrationPortable)
                         ' Visibility is set on every confirmed close, so the label follows the
-                        ' current licence either way.
-                        If CustomConfiguration.RegistrationITS2011(Me.mvarLicense) Then
+                        ' current licence either way: it shows while the product is not activated.
+                        If Not IsActivated() Then
                             Me.RLActivation.Visible = True
                             Dim MyKeyData As KeyActivationData
                             MyKeyData = CType(KeyActivationData.GetKeyActivation, KeyActivationData)

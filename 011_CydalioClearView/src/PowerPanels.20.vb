@@ -164,42 +164,6 @@ Partial Public Class PowerPanels
     ''' </summary>
     Public Sub OnPivotGraphEvents(ByRef MySender As PivotGraph, MyProperty As PivotGraphEvents, ByRef MyData As Object) Implements IPivotGraphEvents.OnPivotGraphEvents
     End Sub
-
-    ''' <summary>
-    ''' Builds all fifteen Chart 2D menu groups in order. They are filled from the graph only when
-    ''' MyPivotGraph is not Nothing.
-    ''' </summary>
-    Private Sub InitialiseGraph2DMenus(ByRef MyPivotGraph As PivotGraph)
-        Me.Cursor = Cursors.WaitCursor
-        SetPanelProgress("Preparing Chart 2D menus...", True)
-        Try
-            ' An exception in any step skips the remaining steps without being reported.
-            InitialiseGraph2DMenuGroup1()
-            InitialiseGraph2DMenuGroup2()
-            InitialiseGraph2DMenuGroup3()
-            InitialiseGraph2DMenuGroup4()
-            InitialiseGraph2DMenuGroup5()
-            InitialiseGraph2DMenuGroup6()
-            InitialiseGraph2DMenuGroup7()
-            InitialiseGraph2DMenuGroup8()
-            InitialiseGraph2DMenuGroup9()
-            InitialiseGraph2DMenuGroup10()
-            InitialiseGraph2DMenuGroup11()
-            InitialiseGraph2DMenuGroup12()
-            InitialiseGraph2DMenuGroup13()
-            InitialiseGraph2DMenuGroup14()
-            InitialiseGraph2DMenuGroup15()
-
-            ' The groups above are built even without a graph. Only UpdateGraph2DMenus needs one.
-            If MyPivotGraph Is Nothing Then Return
-
-            SetPanelProgress("Initialising Chart 2D menus...", True)
-            UpdateGraph2DMenus()
-        Catch ex As Exception
-        End Try
-        SetPanelProgress(String.Empty, False)
-        Me.Cursor = Cursors.Default
-    End Sub
 #End Region
 
 #Region " PowerPanels internal variables / properties "

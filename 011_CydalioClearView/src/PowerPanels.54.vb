@@ -181,4 +181,23 @@ Partial Public Class PowerPanels
             Return Me.CurrentPanelViewer.SmartPanels.Count
         End Get
     End Property
+
+    ''' <summary>
+    ''' Fills the panel menu's links with the panels that follow the current panel in its sheet's
+    ''' cascade (a click selects that panel) and enables the menu when there is one.
+    ''' </summary>
+    Private Sub PreparePanelLinkMenus()
+        Dim MySheet As CVReportSheet = CType(Me.CurrentSheet, CVReportSheet)
+        Dim MyPanel As SmartPanel = CType(Me.CurrentPanel, SmartPanel)
+        If MySheet Is Nothing OrElse MyPanel Is Nothing Then Return
+        Dim MyLinks As CascadePanels = MySheet.NextCascadePanels(MyPanel)
+        If MyLinks Is Nothing Then Return
+        For Each MyLink As SmartPanel In MyLinks
+            Dim MyItem As New System.Windows.Forms.ToolStripMenuItem(MyLink.Text)
+            MyItem.Tag = MyLink
+            AddHandler MyItem.Click, Sub(MySender, e) CType(CType(MySender, ToolStripItem).Tag, SmartPanel).Focus()
+            Me.MenuPanelLinks.DropDownItems.Add(MyItem)
+        Next
+        Me.MenuPanelLinks.Enabled = Me.MenuPanelLinks.DropDownItems.Count > 0
+    End Sub
 End Class

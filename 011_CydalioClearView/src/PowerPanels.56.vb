@@ -19,31 +19,6 @@ Partial Public Class PowerPanels
 		OnRBPastePanel(Nothing, System.EventArgs.Empty)
 	End Sub
 
-	Private Sub OnMenuEdit(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-		Dim MyPivots As Cydalio.Win.OLAP.PivotTable
-		Dim MyEditor As PowerMDXDesigner
-
-		MyPivots = Me.PivotTable
-		If (MyPivots Is Nothing) Then
-			Exit Sub
-		End If
-		' The editor is built from the pivot's DefaultDataSource, so the query is edited against
-		' that source.
-		MyEditor = New PowerMDXDesigner(Me, MyPivots.DefaultDataSource)
-		' Dispose runs in Finally, so the dialog is released even if initialisation throws.
-		Try
-			MyEditor.InitialiseControls()
-			MyEditor.InitialisePivotTable(MyPivots)
-			MyEditor.ShowDialog(Me)
-			' The chart is applied only on confirmation. Cancelling leaves the pivot's chart as it
-			' was.
-			If MyEditor.DialogOk Then
-				FlexGridSetGraphChart(MyPivots, MyEditor.GetGraphChart())
-			End If
-		Finally
-			If Not (MyEditor Is Nothing) Then MyEditor.Dispose()
-		End Try
-	End Sub
 
 	Private Sub OnPanelHeaderMenuClick(ByVal MySender As Object, ByVal e As System.EventArgs)
 		Dim MyReportSheet As Cydalio.Win.OLAP.Source.CVReportSheet
@@ -272,7 +247,7 @@ Partial Public Class PowerPanels
 		If MyPanel.Controls.Count <= 0 Then
 			Exit Sub
 		End If
-		FlexGridLayoutAreaClear(MyReportSheet, MyPanel, True)
+		MyReportSheet.ClearPanel(MyPanel, True)
 	End Sub
 	''' <summary>
 	''' The report document that holds the sheet (Nothing without a sheet).

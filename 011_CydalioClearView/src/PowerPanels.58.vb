@@ -22,7 +22,7 @@ Partial Public Class PowerPanels
 			Dim X As Cydalio.Connectors.Olap.Action
 			X = CType(MyValue, Cydalio.Connectors.Olap.Action)
 			Select Case X.Type
-				Case ActionTypeEnum.ActionTypeUrl
+				Case ActionTypeEnum.URL
 					Dim mySheet As Cydalio.Solutions.ReportSheetType
 					Dim myGroup As Cydalio.Solutions.ReportGroupType
 					Dim myPanel As Cydalio.Solutions.ReportPanelType
@@ -50,19 +50,18 @@ Partial Public Class PowerPanels
 					DockingTabFill.SelectedTab = dr
 					IsDocumentChanged = False
 					dr.Focus()
-				Case ActionTypeEnum.ActionTypeHtml
-				Case ActionTypeEnum.ActionTypeStatement
-				Case ActionTypeEnum.ActionTypeDataset
-				Case ActionTypeEnum.ActionTypeRowset
-				Case ActionTypeEnum.ActionTypeCommandline
-				Case ActionTypeEnum.ActionTypeProprietary
-				Case ActionTypeEnum.ActionTypeReport
-				Case ActionTypeEnum.ActionTypeDrillthrough
+				Case ActionTypeEnum.HTML
+				Case ActionTypeEnum.Statement
+				Case ActionTypeEnum.Dataset
+				Case ActionTypeEnum.Rowset
+				Case ActionTypeEnum.CommandLine
+				Case ActionTypeEnum.Proprietary
+				Case ActionTypeEnum.Report
+				Case ActionTypeEnum.DrillThrough
 					Dim FrmDrillThrough As FormDrillThrough
 					Dim P As Cydalio.Win.OLAP.PivotTable
-					' CType throws if CurrentControl holds a control other than a pivot table, so
-					' the Nothing check below only covers the case of no current control.
-					P = CType(CurrentControl, Cydalio.Win.OLAP.PivotTable)
+					' The drill-through runs on the active pivot table; without one nothing opens.
+					P = Me.PivotTable
 					If P Is Nothing = True Then Exit Sub
 					FrmDrillThrough = New FormDrillThrough(P, X)
 					' A form shown with ShowDialog is not disposed when it closes, so it is

@@ -48,18 +48,18 @@ Partial Public Class PowerPanels
                 imgAlignment.AlignHorz = ImageAlignHorzEnum.Center
                 imgAlignment.KeepAspectRatio = True
 
-                m_printDoc.PrintPreview.Document.Attributes.RecordInfo.Enabled = True
+                m_printDoc.Attributes.RecordInfo.Enabled = True
 
-                m_printDoc.PrintPreview.Document.Body.UnitType = CType(5, C1.C1Preview.UnitTypeEnum)
+                m_printDoc.Body.UnitType = CType(5, C1.C1Preview.UnitTypeEnum)
                 ' Clearing first leaves the captured image as the only body content.
-                m_printDoc.PrintPreview.Document.Body.Clear()
-                m_printDoc.PrintPreview.Document.Body.Pictures.Add(imgLogo, "100%", "100%", imgAlignment)
+                m_printDoc.Body.Clear()
+                m_printDoc.Body.Pictures.Add(imgLogo, "100%", "100%", imgAlignment)
 
-                m_printDoc.PrintPreview.Document.Body.ProcessPageFields(Nothing)
+                m_printDoc.Body.ProcessPageFields(Nothing)
 
                 ' Using disposes the dialog once the modal ShowDialog returns.
                 Using prevDlg As New C1PrintPreviewDialog
-                    prevDlg.Document = m_printDoc.PrintPreview
+                    prevDlg.Document = m_printDoc
                     prevDlg.ShowDialog(Me)
                 End Using
 

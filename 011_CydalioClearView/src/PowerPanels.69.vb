@@ -105,7 +105,7 @@ Partial Public Class PowerPanels
 
             GraphMenuQuery = New PivotGraphQuery
             GraphMenuQuery.Caption = PivotGraphMeasure.Caption
-            GraphMenuQuery.UniqueName = CType(PivotGraphMeasure, PivotMeasure).UniqueName
+            GraphMenuQuery.UniqueName = CType(PivotGraphMeasure, PivotMeasure).Name
             GraphMenuQuery.PanelID = CType(PivotGraphPanel, SmartPanel).ID
             ' A per-measure query keeps the single measure in Tag, while the all-measures
             ' queries below keep the collection.
@@ -125,7 +125,7 @@ Partial Public Class PowerPanels
 
             Me.RSBPivotGraph2D.Items.Add(New RibbonSeparator)
 
-            AddGraphMenu = New RibbonButton(Localization.Instance.GetText("..."))
+            AddGraphMenu = New RibbonButton("...")
 
             AddGraphQuery = New PivotGraphQuery
             AddGraphQuery.Caption = String.Empty
@@ -208,7 +208,7 @@ Partial Public Class PowerPanels
 
             GraphMenuQuery = New PivotGraph3DQuery
             GraphMenuQuery.Caption = PivotGraphMeasure.Caption
-            GraphMenuQuery.UniqueName = PivotGraphMeasure.UniqueName
+            GraphMenuQuery.UniqueName = PivotGraphMeasure.Name
             GraphMenuQuery.PanelID = CType(PivotGraph3DPanel, SmartPanel).ID
             GraphMenuQuery.Tag = PivotGraphMeasure
 

@@ -139,7 +139,7 @@ Partial Public Class PowerPanels
                 mvarType = mvarMyPage.GetType.GetInterface(GetType(IBaseDocumentHelper).ToString)
                 If Not mvarType Is Nothing AndAlso mvarType.IsInterface Then
                     mvarBaseDocument = CType(mvarMyPage, IBaseDocumentHelper)
-                    mvarBaseDocument.Disconnect(MyServer)
+                    CType(mvarBaseDocument, CVMultiReport).ClearPanelWithThisReportServer(MyServer)
                 End If
             Next
         Catch ex As Exception
@@ -168,7 +168,7 @@ Partial Public Class PowerPanels
         mvarMyDocument = CType(Me.CurrentDocument, IBaseDocument)
         mvarCount = Not mvarMyDocument Is Nothing
         If Not mvarCount Then Exit Sub
-        mvarDocumentName = mvarMyDocument.DocumentName
+        mvarDocumentName = CType(mvarMyDocument, System.Windows.Forms.Control).Text
         mvarCount = Not (String.IsNullOrWhiteSpace(mvarDocumentName))
         If Not mvarCount Then Exit Sub
 
@@ -207,17 +207,11 @@ Partial Public Class PowerPanels
 #Region "User Interface Events"
 
 
-    Private Sub RBPowerPanelsRepository_Click(ByVal MySender As Object, ByVal e As System.EventArgs)
-        ' Clicks are ignored while mvarFirstPass is set.
-        If mvarFirstPass Then Exit Sub
-        Call Me.ExplorerManager.OnShowDetail(Me.RBItemSelecter.Tag)
-    End Sub
-
     Private Sub RBRepositoryConnect_Click(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Call OnRepositoryConnect(Nothing, EventArgs.Empty)
+        Call Me.RepositoriesSource.RegisterPowerPanelsRepository()
         ' The explorer is refreshed after the connect attempt so it shows the current repository
         ' state.
-        Call Me.RepositoryExplorer.RefreshRepository()
+        Call Me.RepositoriesSource.Refresh()
     End Sub
 
 #End Region

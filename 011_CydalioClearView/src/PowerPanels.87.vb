@@ -150,24 +150,24 @@ Partial Public Class PowerPanels
 
         Select Case MyProperty
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.SchemaStart
+            Case Cydalio.Win.OLAP.SQLTableEvents.AnalysingQuery
                 SetPanelProgress("Analyzing query...", True)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.Executing
+            Case Cydalio.Win.OLAP.SQLTableEvents.ExecutingQuery
                 SetPanelProgress("Executing query...", True)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.CacheStart
+            Case Cydalio.Win.OLAP.SQLTableEvents.DisplayingCellset
                 SetPanelProgress("Displaying...", True)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.ExecuteComplete
+            Case Cydalio.Win.OLAP.SQLTableEvents.ExecutionCompleted
                 SetPanelProgress("", False)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.CacheExecuteComplete
+            Case Cydalio.Win.OLAP.SQLTableEvents.DisplayedCellset
                 SetPanelProgress("", False)
 
             ' The modal error box appears before the progress is cleared, so the progress text
             ' stays until it is dismissed.
-            Case Cydalio.Win.OLAP.SQLTableEvents.ErrorMessage
+            Case Cydalio.Win.OLAP.SQLTableEvents.ExecutionError
                 If Not MyData Is Nothing Then
                     myerror = TryCast(MyData, ApplicationError)
                     If Not String.IsNullOrEmpty(myerror.Description) Then
@@ -176,10 +176,10 @@ Partial Public Class PowerPanels
                 End If
                 SetPanelProgress("", False)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.CloseConnection
+            Case Cydalio.Win.OLAP.SQLTableEvents.ExecutionCancelled
                 SetPanelProgress("", False)
 
-            Case Cydalio.Win.OLAP.SQLTableEvents.Cancelling
+            Case Cydalio.Win.OLAP.SQLTableEvents.ExecutionCancelling
                 SetPanelProgress("Cancelling query...", True)
 
         End Select

@@ -67,10 +67,6 @@ Partial Public Class PowerPanels
     Private Function IsSegmentationControl() As Boolean
         Dim FPresent As Boolean
 
-        ' An open DAX filter grid counts as present even when no segmentation control exists.
-        FPresent = Not PivotGridDAXFilters Is Nothing
-        If FPresent Then Return True
-
         FPresent = Not SegmentationControl Is Nothing
         If FPresent Then
             IsSegmentationControl = True
@@ -112,24 +108,18 @@ Partial Public Class PowerPanels
         SegmentationExplorer.FilterSegmentations.Add(MySegmentation)
         SegmentationExplorer.HighlightSegmentations.Add(MySegmentation)
 
-        If MySegmentation.Measure Is Nothing Then Exit Sub
+        If MySegmentation.PivotMeasure Is Nothing Then Exit Sub
 
         ' The open view is reset only when this is the measure's own current segmentation.
         ' Names are compared by exact string equality.
         FOtherSegmentation = True
-        If MySegmentation.Measure.IsSegmented Then
-            If MySegmentation.Measure.Segmentation.Name.Equals(MySegmentation.Name) Then
+        If MySegmentation.PivotMeasure.IsSegmentationDefined Then
+            If MySegmentation.PivotMeasure.Segmentation.Name.Equals(MySegmentation.Name) Then
                 FOtherSegmentation = False
             End If
         End If
 
-        ' The DAX filter grid takes precedence. When it exists, the segmentation control is
-        ' not reset.
         Select Case True
-            Case Not PivotGridDAXFilters Is Nothing
-                If Not FOtherSegmentation Then
-                    SendMessage(PivotGridDAXFilters, Cydalio.Win.OLAP.PivotTableOperations.DAX_Reset_FiltersRecords, MySegmentation)
-                End If
             Case Not SegmentationControl Is Nothing
                 If Not FOtherSegmentation Then
                     SegmentationControl.ResetSegmentation(MySegmentation)
@@ -139,13 +129,8 @@ Partial Public Class PowerPanels
     Public Sub OnRunSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnRunSegmentation
 
         ' The explorer lists are added to without being cleared, so earlier runs stay listed.
-        ' When neither view is open, the lists are left unchanged.
+        ' Without a segmentation control, the lists are left unchanged.
         Select Case True
-            Case Not PivotGridDAXFilters Is Nothing
-                SendMessage(PivotGridDAXFilters, Cydalio.Win.OLAP.PivotTableOperations.DAX_Set_FiltersActiveCell, MySegmentation)
-                SegmentationExplorer.ActiveSegmentations.Add(MySegmentation)
-                SegmentationExplorer.FilterSegmentations.Add(MySegmentation)
-                SegmentationExplorer.HighlightSegmentations.Add(MySegmentation)
             Case Not SegmentationControl Is Nothing
                 SegmentationControl.RunSegmentation(MySegmentation)
                 SegmentationExplorer.ActiveSegmentations.Add(MySegmentation)

@@ -63,7 +63,7 @@ Partial Public Class PowerPanels
         If String.IsNullOrEmpty(PanelID) Then Return
 
         Select Case MyProperty
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.CreatePivotGraph
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.AddCurrentMemberGraph
                 ' A graph is built only from a PivotGraphQuery of exactly that type, and only once
                 ' the sender is segmented. In every other case the handler returns without running
                 ' the later blocks.
@@ -100,7 +100,7 @@ Partial Public Class PowerPanels
         End Select
 
         Select Case MyProperty
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryExecuting
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutingQuery
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim parentPanel As SmartPanel = DirectCast(MySender.Parent, SmartPanel)
                     ' Controls(0) of the panel is treated as the progress indicator, and no other
@@ -109,10 +109,10 @@ Partial Public Class PowerPanels
                         parentPanel.Controls(0).Visible = True
                     End If
                 End If
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryExecuted, _
-                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryCancelling, _
-                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryCancelled, _
-                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryFailed
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCompleted, _
+                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelling, _
+                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelled, _
+                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionError
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim parentPanel As SmartPanel = DirectCast(MySender.Parent, SmartPanel)
                     If parentPanel.Controls.Count > 0 AndAlso parentPanel.Controls(0).Visible Then
@@ -121,7 +121,7 @@ Partial Public Class PowerPanels
                 End If
                 ' A failure is recorded only when the data is exactly an ApplicationError. Any
                 ' other data just hides the indicator.
-                If MyProperty = Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryFailed Then
+                If MyProperty = Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionError Then
                     If Not MyData Is Nothing AndAlso MyData.GetType Is GetType(Cydalio.Common.ErrorInfo.ApplicationError) Then
                         Dim myError As Cydalio.Common.ErrorInfo.ApplicationError = DirectCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
                         If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
@@ -146,17 +146,17 @@ Partial Public Class PowerPanels
         End Select
 
         Select Case MyProperty
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryAnalyzing
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.AnalysingQuery
                 SetPanelProgress("Analyzing query...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryExecuting
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutingQuery
                 SetPanelProgress("Executing query...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryExecuted
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCompleted
                 SetPanelProgress(String.Empty, False)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryCancelling
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelling
                 SetPanelProgress("Cancelling query...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.QueryCancelled
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelled
                 SetPanelProgress(String.Empty, False)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.DataDisplaying
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Displaying
                 SetPanelProgress("Displaying data...", True)
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim parentPanel As SmartPanel = DirectCast(MySender.Parent, SmartPanel)
@@ -164,11 +164,11 @@ Partial Public Class PowerPanels
                         parentPanel.Controls(0).Visible = True
                     End If
                 End If
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.DataDisplayed
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Displayed
                 If Not Me.IsDocumentChanged Then
                     Me.InitialiseRibbon()
                 End If
-                ' A segmented sender gets its ribbon refresh on SegmentationExecutionFinished
+                ' A segmented sender gets its ribbon refresh on Segmentation_Completed
                 ' instead.
                 If Not MySender.IsSegmented Then
                     Me.InitialiseRibbon()
@@ -179,24 +179,24 @@ Partial Public Class PowerPanels
                         parentPanel.Controls(0).Visible = False
                     End If
                 End If
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.CellsetExtracting, _
-                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.CellsetInfoExtracting
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExtractingCellSet, _
+                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExtractedCellSet
                 SetPanelProgress("Extracting Cellset info...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.DataPreparing
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.PreparingData
                 SetPanelProgress("Preparing data...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.DataPrepared
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.PreparedData
                 SetPanelProgress(String.Empty, False)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.SegmentationRunning
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Segmentation_Running
                 SetPanelProgress("Running Segmentation Analysis...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.SegmentationRemoving
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Segmentation_Removing
                 SetPanelProgress("Removing Segmentation Analysis...", True)
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.SegmentationExecutionFinished
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Segmentation_Completed
                 SetPanelProgress(String.Empty, False)
                 ' Exit Select ends the handler here as well, since this is the last block.
                 If MyData Is Nothing Then Exit Select
                 '>Get the segmentation.
                 If Not MyData.GetType Is GetType(Cydalio.Olap.Data.Segmentation) Then Exit Select
-                Dim myMeasure As PivotMeasure = DirectCast(DirectCast(MyData, Cydalio.Olap.Data.Segmentation).Measure, PivotMeasure)
+                Dim myMeasure As PivotMeasure = DirectCast(DirectCast(MyData, Cydalio.Olap.Data.Segmentation).PivotMeasure, PivotMeasure)
                 If myMeasure Is Nothing Then Return
                 ' Explorers and ribbon are refreshed only when the sender still holds a
                 ' segmentation.
@@ -204,9 +204,8 @@ Partial Public Class PowerPanels
                     Me.InitialiseExplorers()
                     Me.InitialiseRibbon()
                 End If
-            ' Removal and failure always refresh explorers and ribbon, whatever the data.
-            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.SegmentationRemoved, _
-                Cydalio.BIAnalysis.Segmentation.SegmentationEvents.SegmentationExecutionFailed
+            ' Removal always refreshes explorers and ribbon, whatever the data.
+            Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.Segmentation_Removed
                 SetPanelProgress(String.Empty, False)
                 Me.InitialiseExplorers()
                 Me.InitialiseRibbon()

@@ -2939,7 +2939,6 @@ Partial Class PowerPanels
         AddHandler Me.RBCopyPanelMembers.Click, AddressOf Me.OnRBCopyPanelMembers
         AddHandler Me.RBPastePanelMembers.Click, AddressOf Me.OnRBPastePanelMembers
         AddHandler Me.RBPastePanel.Click, AddressOf Me.OnRBPastePanel
-        AddHandler Me.RBSnapShot.Click, AddressOf Me.OnRBSnapShotNewWindow
         AddHandler Me.RSBConnectToCube.Click, AddressOf Me.OnRSBConnectToCube
         AddHandler Me.RSBStartPage.Click, AddressOf Me.OnRBStartPage
         AddHandler Me.RBStartPageAddReportGroup.Click, AddressOf Me.OnRBStartPageAddReportGroup
@@ -2982,7 +2981,6 @@ Partial Class PowerPanels
         AddHandler Me.RGGraph3DSettings.DialogLauncherClick, AddressOf Me.RGGraph3DSettings_DialogLauncherClick
         AddHandler Me.MenuCopy.Click, AddressOf Me.OnMenuCopy
         AddHandler Me.MenuPaste.Click, AddressOf Me.OnMenuPaste
-        AddHandler Me.MenuEdit.Click, AddressOf Me.OnMenuEdit
         AddHandler Me.MenuClear.Click, AddressOf Me.OnMenuClear
         AddHandler Me.RBPrintPrint.Click, AddressOf Me.OnMenuPrint
         AddHandler Me.RBPrintPreview.Click, AddressOf Me.OnMenuPrintPreview
@@ -2998,7 +2996,6 @@ Partial Class PowerPanels
         AddHandler Me.RSBFilterExplorer.Click, AddressOf Me.OnFilterExplorer
         AddHandler Me.RSBCubeExplorer.Click, AddressOf Me.OnCubeExplorer
         AddHandler Me.RBPublishPowerPanelsRepository.Click, AddressOf Me.OnPublishPowerPanelsRepository
-        AddHandler Me.RBPowerPanelsRepository.Click, AddressOf Me.RBPowerPanelsRepository_Click
         AddHandler Me.RBRepositoryConnect.Click, AddressOf Me.RBRepositoryConnect_Click
         AddHandler Me.RBParameterCreate.Click, AddressOf Me.OnMenuCreateParameter
         AddHandler Me.RBGraph3DTypeBar.Click, AddressOf Me.OnGraph3dType

@@ -133,6 +133,11 @@ Partial Public Class PowerPanels
 
 #Region "Local Repository Functions"
 
+    ' The pivot view mode and the style XML of each mode that SolutionPivotStyle reads; no piece
+    ' sets them, so the property gives Nothing (no solution style) as it does for an empty style.
+    Private MyPivotViewMode As Integer
+    Private pivotStyleC, pivotStylev, pivotStyleH As String
+
     Public ReadOnly Property SolutionPivotStyle() As Cydalio.Solutions.SolutionPivotStyle Implements ISolutionClientObjects.SolutionPivotStyle
         Get
             Dim MyPivotStyle As Cydalio.Solutions.SolutionPivotStyle = Nothing
