@@ -17,6 +17,11 @@ End Namespace
 
 Namespace C1.Win.C1FlexGrid
 
+    ' The look a grid is drawn in, as the grids set it.
+    Public Enum VisualStyle
+        Office2010Blue
+    End Enum
+
     Public Enum AggregateEnum
         None
         Clear
@@ -1443,7 +1448,7 @@ Namespace C1.Win.C1FlexGrid
         Public Property ShowCellLabels As Boolean
         Public Property SubtotalPosition As SubtotalPositionEnum = SubtotalPositionEnum.BelowData
         Public Property Redraw As Boolean = True
-        Public Property VisualStyle As Integer
+        Public Property VisualStyle As VisualStyle
 
         Private mBorderStyle As Util.BaseControls.BorderStyleEnum = Util.BaseControls.BorderStyleEnum.Fixed3D
         Public Shadows Property BorderStyle As Util.BaseControls.BorderStyleEnum
