@@ -1448,6 +1448,7 @@ Namespace C1.Win.C1FlexGrid
         Public Property ShowCellLabels As Boolean
         Public Property SubtotalPosition As SubtotalPositionEnum = SubtotalPositionEnum.BelowData
         Public Property Redraw As Boolean = True
+        Public Property SheetBorder As Color = SystemColors.ControlDark
         Public Property VisualStyle As VisualStyle
 
         Private mBorderStyle As Util.BaseControls.BorderStyleEnum = Util.BaseControls.BorderStyleEnum.Fixed3D
