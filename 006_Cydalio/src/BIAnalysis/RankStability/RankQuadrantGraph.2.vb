@@ -104,8 +104,8 @@ Namespace BIAnalysis.RankStability
         End Property
         ''' <summary>
         ''' Each quadrant has two colour properties, and every setter here follows the same steps.
-        ''' An unchanged value is ignored so no rebuild happens. A changed value is stored, the
-        ''' icons are rebuilt, then bBypassRebuildChart is set.
+        ''' An unchanged value is ignored so no redraw happens. A changed value is stored, the
+        ''' graph is redrawn, then bBypassRebuildChart is set.
         ''' </summary>
         Public Property LowHighColor() As Color
             Get
@@ -114,16 +114,15 @@ Namespace BIAnalysis.RankStability
             Set(ByVal value As Color)
                 ' Color.Equals compares the name and known-colour state as well as the ARGB value,
                 ' so replacing FromArgb(255, 0, 0) with Color.Red counts as a change and still
-                ' rebuilds the icons.
+                ' redraws the graph.
                 Dim bChanged As Boolean = Not Me.mvarLowHighColor.Equals(value)
                 If Not bChanged Then
                     Return
                 End If
-                ' The field is stored before RebuildImageLists so the rebuilt icons use the new
-                ' colour. If the rebuild throws, the colour stays changed but bBypassRebuildChart
-                ' is not set.
+                ' The field is stored before the redraw is asked for, so the graph is drawn in the
+                ' new colour.
                 Me.mvarLowHighColor = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -137,7 +136,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarLowHighColor2 = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -151,7 +150,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarHighHighColor = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -165,7 +164,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarHighHighColor2 = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -179,7 +178,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarLowLowColor = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -193,7 +192,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarLowLowColor2 = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -207,7 +206,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarHighLowColor = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property
@@ -221,7 +220,7 @@ Namespace BIAnalysis.RankStability
                     Return
                 End If
                 Me.mvarHighLowColor2 = value
-                Me.RebuildImageLists()
+                Me.Invalidate()
                 Me.bBypassRebuildChart = True
             End Set
         End Property

@@ -151,9 +151,9 @@ Partial Public Class RankQuadrantGraph
     '----------------------------------------------------------------------------------------
     Public ReadOnly Property HeaderColor1() As System.Drawing.Color
         Get
-            ' The scheme is read from ConfigSettings on every access and never cached, so a change
+            ' The scheme is read from the graph's colour schema on every access and never cached, so a change
             ' there shows at the next paint. Schemes not listed fall back to Green.
-            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = ConfigSettings.HeaderColorSchema
+            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = Me.ColorSchema
             Select Case color_schema
 
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Green
@@ -189,8 +189,8 @@ Partial Public Class RankQuadrantGraph
     '----------------------------------------------------------------------------------------
     Public ReadOnly Property HeaderColor2() As System.Drawing.Color
         Get
-            ' Read from ConfigSettings on every access. Schemes not listed fall back to Green.
-            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = ConfigSettings.HeaderColorSchema
+            ' Read from the graph's colour schema on every access. Schemes not listed fall back to Green.
+            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = Me.ColorSchema
             Select Case color_schema
 
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Green
@@ -225,8 +225,8 @@ Partial Public Class RankQuadrantGraph
     '----------------------------------------------------------------------------------------
     Public ReadOnly Property HeaderBorderColor() As System.Drawing.Color
         Get
-            ' Read from ConfigSettings on every access. Schemes not listed fall back to Black.
-            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = ConfigSettings.HeaderColorSchema
+            ' Read from the graph's colour schema on every access. Schemes not listed fall back to Black.
+            Dim color_schema As Cydalio.Common.Constants.ColorSchemaEnum = Me.ColorSchema
             Select Case color_schema
 
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Green
@@ -260,11 +260,11 @@ Partial Public Class RankQuadrantGraph
             ' Matches SmartPanel only by exact type, so a subclass of SmartPanel is not matched.
             ' When there is no match the getter ends without a Return and yields Nothing, not an
             ' empty string.
-            If (Me.RankStabilityControl IsNot Nothing) AndAlso (Me.RankStabilityControl.GetType Is GetType(SmartPanel)) Then
+            If (Me.Parent IsNot Nothing) AndAlso (Me.Parent.GetType Is GetType(SmartPanel)) Then
                 flag = True
             End If
             If flag Then
-                Return CType(Me.RankStabilityControl, SmartPanel).PanelID
+                Return CType(Me.Parent, SmartPanel).PanelID
             End If
 
 
@@ -362,20 +362,6 @@ Partial Public Class RankQuadrantGraph
     ' Purpose    : Define colour 2 when back colour changes
     ' Parameters : MyBackColor 
     '---------------------------------------------------------------------------------------
-    Protected Overridable Sub DefineBackColor(ByVal MyBackColor As Color)
-
-        ' MyBackColor only reaches InitializeGradientColours. Both gradient stops are then set to
-        ' the default back colour whatever was passed. They are assigned to the fields directly,
-        ' skipping the property setters, so nothing is invalidated here.
-        InitializeGradientColours(Me, MyBackColor)
-
-        Me.mvarMouseOverOptionsForm.BackColor = DefaultBackColor
-
-        mvarBackColour1 = RankAnalysisScrollableControl.DefaultBackColor()
-        mvarBackColour2 = RankAnalysisScrollableControl.DefaultBackColor()
-
-    End Sub
-
     Private Sub Recalculate()
 
     End Sub

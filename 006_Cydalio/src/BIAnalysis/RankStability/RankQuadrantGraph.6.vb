@@ -47,9 +47,9 @@ Partial Public Class RankQuadrantGraph
             ' section.
             .Append("<Caption><![CDATA[XXX]]></Caption>".Replace("XXX", Me.Caption))
             .Append("<UniqueName><![CDATA[XXX]]></UniqueName>".Replace("XXX", Me.UniqueName))
-            ' PanelID is taken from ControlID here, not from the panel ID passed to
+            ' PanelID is the graph's own panel ID here, not the panel ID passed to
             ' PreparePivotGraphQuery.
-            .Append("<PanelID><![CDATA[XXX]]></PanelID>".Replace("XXX", Me.ControlID))
+            .Append("<PanelID><![CDATA[XXX]]></PanelID>".Replace("XXX", Me.PanelID))
 
             sVal = ""
             ' Each colour is written as Name:ARGB; with the ARGB as a signed Int32. For example,
@@ -179,9 +179,9 @@ Partial Public Class RankQuadrantGraph
     ''' Does nothing when there is no owner or when the owner holds no RankQuadrantGraph entries.
     ''' </summary>
     Public Overridable Sub Remove() Implements IRemoveFromOwner.Remove
-        If MyParent Is Nothing Then Exit Sub
-        If MyParent.QueryCollectionOfType(Of RankQuadrantGraph).Count <= 0 Then Exit Sub
-        MyParent.QueryCollectionOfType(Of RankQuadrantGraph).Remove(Me)
+        If Me.RankTrendTable Is Nothing Then Exit Sub
+        If Me.RankTrendTable.RankQuadrantGraphs.Count <= 0 Then Exit Sub
+        Me.RankTrendTable.RankQuadrantGraphs.Remove(Me)
 
     End Sub
 

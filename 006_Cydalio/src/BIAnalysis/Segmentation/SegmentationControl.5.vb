@@ -149,19 +149,6 @@ Namespace BIAnalysis.Segmentation
             End Get
         End Property
 
-        Public ReadOnly Property IsPrintEnabled() As Boolean
-            Get
-                ' Printing needs at least one panel in the first panel group. OrElse
-                ' short-circuits, so PanelGroup(0) is only indexed once the group is known to be
-                ' non-empty.
-                If Not (Me.PanelGroup Is Nothing OrElse Me.PanelGroup.Count <= 0) AndAlso Not (Me.PanelGroup(0).Panels Is Nothing OrElse Me.PanelGroup(0).Panels.Count <= 0) Then
-                    Return True
-                Else
-                    Return False
-                End If
-            End Get
-        End Property
-
         Public ReadOnly Property PanelID() As String
             Get
                 ' Falls back to this control's own ID when not hosted in a SmartPanel.

@@ -63,23 +63,23 @@ Partial Public Class PivotGraph3DData
 
                 If Not data Is Nothing Then
                     ' Counts include both bounds, so bounds 1 to 4 give 4 columns. Rows follow the
-                    ' first dimension of Values and columns the second.
-                    data.ColumnCount = Values.GetUpperBound(1) - Values.GetLowerBound(1) + 1
-                    data.RowCount = Values.GetUpperBound(0) - Values.GetLowerBound(0) + 1
+                    ' first dimension of Me.Data and columns the second.
+                    data.ColumnCount = Me.Data.GetUpperBound(1) - Me.Data.GetLowerBound(1) + 1
+                    data.RowCount = Me.Data.GetUpperBound(0) - Me.Data.GetLowerBound(0) + 1
                     data.RowOrigin = 0
                     data.ColumnOrigin = 0
                     data.RowDelta = 1
                     data.ColumnDelta = 1
 
                     For series = _
-                        Values.GetLowerBound(0) To _
-                        Values.GetUpperBound(0)
+                        Me.Data.GetLowerBound(0) To _
+                        Me.Data.GetUpperBound(0)
 
-                        For i = Values.GetLowerBound(1) To Values.GetUpperBound(1)
-                            ' Values is read as 1-based, so Values(1, 1) lands in grid cell (0,
+                        For i = Me.Data.GetLowerBound(1) To Me.Data.GetUpperBound(1)
+                            ' Me.Data is read as 1-based, so Me.Data(1, 1) lands in grid cell (0,
                             ' 0); a lower bound of 0 would pass -1 as a grid index.
                             data.SetValue(series - 1, i - 1, _
-                                CDbl(Values(series, i)))
+                                CDbl(Me.Data(series, i)))
                         Next
                     Next
                 End If

@@ -11,7 +11,7 @@ Partial Public Class PivotGraph3DData
     ''' must not be Nothing.
     ''' </summary>
     Public Sub SetStylesForGraph(ByVal MyPivotGraph2D As PivotGraph3D)
-        With MyPivotGraph2D.PivotGraph3D
+        With MyPivotGraph2D.Chart3D
             Dim MyPivotGraph3DSetting As PivotGraph3DSetting = MyPivotGraph2D.PivotGraph3DSetting
             Dim MyStyles As PivotGraph3DStyle = MyPivotGraph3DSetting.AreaStyle
             With .ChartArea.Style
@@ -24,8 +24,8 @@ Partial Public Class PivotGraph3DData
                 .Border.Color = MyStyles.BorderColor
                 .Border.Thickness = MyStyles.BorderWidth
                 .ForeColor = MyStyles.ForeColor
-                .GradientStyle = CType(MyStyles.Gradient, GradientStyleEnum)
-                .HatchStyle = CType(MyStyles.Hatch, HatchStyleEnum)
+                .GradientStyle = CType(MyStyles.Gradient, C1.Win.C1Chart.GradientStyleEnum)
+                .HatchStyle = CType(MyStyles.Hatch, C1.Win.C1Chart.HatchStyleEnum)
                 .HorizontalAlignment = CType(MyStyles.Horizontal, AlignHorzEnum)
                 .ImageAlignment = CType(MyStyles.ImageAlignment, AlignImageEnum)
                 .Opaque = MyStyles.Opaque

@@ -139,15 +139,15 @@ Partial Public Class PivotGraph3DData
 	End Property
 	
 	Public Sub DisplayGraph(ByVal MyPivotGraph3D As Cydalio.Win.OLAP.PivotGraph3D)
-		DisplayGraphError(MyPivotGraph3D, False)
-		' Exceptions from drawing are swallowed, so the second DisplayGraphError call still runs
-		' after a failed draw.
+		' The chart stays hidden while it is rebuilt. Exceptions from drawing are swallowed, so
+		' it is shown again after a failed draw.
+		MyPivotGraph3D.Visible = False
 		Try
-			InitializeGraph(MyPivotGraph3D)
-			DisplayGraphFun(MyPivotGraph3D)
+			SetStylesForGraph(MyPivotGraph3D)
+			SetDataFor3DGraph(MyPivotGraph3D)
 		Catch ex As Exception
 		End Try
-		DisplayGraphError(MyPivotGraph3D, True)
+		MyPivotGraph3D.Visible = True
 	End Sub
 	
 #End Region

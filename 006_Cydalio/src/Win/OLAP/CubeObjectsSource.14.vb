@@ -162,40 +162,6 @@ Namespace Win.OLAP
             e.Node.Collapse()
         End Sub
 
-        Protected Overridable Sub OnDimensionSourceBeforeExpand(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
-            Dim bFound As Boolean
-
-            bFound = e.Node Is Nothing
-            If bFound Then Exit Sub
-
-            bFound = e.Node.Tag Is Nothing
-            If bFound Then Exit Sub
-
-            bFound = Not (e.Node.Nodes.Count = 1)
-            If bFound Then Exit Sub
-
-            ' A single child named "_node_Dummy_" marks a node whose children are not loaded yet;
-            ' any other child layout means it was already filled and is left as is.
-            bFound = Not e.Node.Nodes(0).Text.Equals("_node_Dummy_")
-            If bFound Then Exit Sub
-
-            ' The tag type must match Level or Member exactly, so an instance of a derived type
-            ' loads nothing here.
-            Select Case True
-                Case e.Node.Tag.GetType() Is GetType(Level)
-                    ' The placeholder is removed before loading, so each node loads at most once;
-                    ' a second expand finds no dummy and exits above.
-                    e.Node.Nodes.Clear()
-                    Me.OnAddLevelMembers(e.Node)
-
-                Case e.Node.Tag.GetType() Is GetType(Member)
-                    'Add Child Members
-                    e.Node.Nodes.Clear()
-                    Me.OnAddChildMembers(e.Node)
-            End Select
-
-        End Sub
-
         Protected Overridable Sub OnDimensionSourceItemDrag(ByVal MySender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
             ' The drag kind depends on DimensionAreaControl, not on where the item is dropped; any
             ' other area value starts no drag.
@@ -214,39 +180,6 @@ Namespace Win.OLAP
 
         Protected Overridable Sub OnDimensionSourceLeave(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        End Sub
-
-        Protected Overridable Sub OnDimensionSourceMouseDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-            Dim MyNode As TreeNode
-            Dim bFound As Boolean
-
-            MyNode = CType(Me.GetNodeAt(e.X, e.Y), TreeNode)
-
-            bFound = MyNode Is Nothing
-            If bFound Then
-                ' Clicking empty space reports Nothing, so listeners can clear their selection.
-                Me.OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.MemberSelectItem, Nothing)
-
-                Exit Sub
-            End If
-
-            ' This is set before the tag check, so a node without a tag still becomes the last
-            ' clicked node.
-            Me.LastNodeClicked = MyNode
-
-            bFound = MyNode.Tag Is Nothing
-            If bFound Then
-                Me.OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.MemberSelectItem, Nothing)
-
-                Exit Sub
-            End If
-
-            bFound = Not (MyNode.Tag Is Nothing)
-            If bFound = False Then
-                Exit Sub
-            End If
-
-            Me.OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.MemberSelectItem, MyNode.Tag)
         End Sub
 
         Protected Overridable Sub OnDimensionSourceMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

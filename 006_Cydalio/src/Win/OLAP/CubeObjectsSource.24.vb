@@ -121,10 +121,6 @@ Namespace Win.OLAP
 #End Region
 #End Region
 #Region "Friend Methods"
-        Friend Overloads Sub BuildCube(ByVal myCube As Cube)
-            Cube = myCube
-        End Sub
-
 #End Region
 #End Region
     End Class

@@ -35,16 +35,16 @@ Partial Public MustInherit Class PivotGraph
             Dim mvarProperty As PivotProperty
             Dim mvarCVStrings As CVStrings
 
-            mvarProperty = PivotGraphData.GetProperty("SecondaryMeasures")
+            mvarProperty = PivotProperties("SecondaryMeasures")
 
             ' A missing property and a stored Nothing are treated the same and give the default.
-            ' The same applies to the other properties kept in the chart data.
+            ' The same applies to the other properties kept in the graph's properties.
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
             If mvarHasSessionData Then
                 mvarCVStrings = CType(mvarProperty.Value, CVStrings)
             Else
-                ' This new empty collection is not stored in the chart data. Items added to it are
+                ' This new empty collection is not stored in the graph's properties. Items added to it are
                 ' lost unless the collection is assigned back through the setter.
                 mvarCVStrings = New CVStrings
             End If
@@ -52,7 +52,7 @@ Partial Public MustInherit Class PivotGraph
             Return mvarCVStrings
         End Get
         Set(ByVal Value As CVStrings)
-            Call PivotGraphData.SetProperty("SecondaryMeasures", GetType(CVStrings), Value)
+            Call PivotProperties.SetProperty("SecondaryMeasures", GetType(CVStrings), Value)
         End Set
     End Property
 
@@ -60,7 +60,7 @@ Partial Public MustInherit Class PivotGraph
         Get
             Dim mvarProperty As PivotProperty
 
-            mvarProperty = PivotGraphData.GetProperty("Caption")
+            mvarProperty = PivotProperties("Caption")
 
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
@@ -73,7 +73,7 @@ Partial Public MustInherit Class PivotGraph
             End If
         End Get
         Set(ByVal Value As String)
-            Call PivotGraphData.SetProperty("Caption", GetType(String), Value)
+            Call PivotProperties.SetProperty("Caption", GetType(String), Value)
         End Set
     End Property
 
@@ -81,7 +81,7 @@ Partial Public MustInherit Class PivotGraph
         Get
             Dim mvarProperty As PivotProperty
 
-            mvarProperty = PivotGraphData.GetProperty("UniqueName")
+            mvarProperty = PivotProperties("UniqueName")
 
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
@@ -92,7 +92,7 @@ Partial Public MustInherit Class PivotGraph
             End If
         End Get
         Set(ByVal Value As String)
-            Call PivotGraphData.SetProperty("UniqueName", GetType(String), Value)
+            Call PivotProperties.SetProperty("UniqueName", GetType(String), Value)
         End Set
     End Property
 
@@ -100,7 +100,7 @@ Partial Public MustInherit Class PivotGraph
         Get
             Dim mvarProperty As PivotProperty
 
-            mvarProperty = PivotGraphData.GetProperty("UniqueName2")
+            mvarProperty = PivotProperties("UniqueName2")
 
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
@@ -111,7 +111,7 @@ Partial Public MustInherit Class PivotGraph
             End If
         End Get
         Set(ByVal Value As String)
-            Call PivotGraphData.SetProperty("UniqueName2", GetType(String), Value)
+            Call PivotProperties.SetProperty("UniqueName2", GetType(String), Value)
         End Set
     End Property
 
@@ -120,13 +120,13 @@ Partial Public MustInherit Class PivotGraph
             Dim mvarText As String
 
             ' The parent must be exactly SmartPanel. A subclass of SmartPanel does not match and
-            ' falls back to TracingInfo.
+            ' falls back to the graph's own name.
             Dim mvarIsSmartPanel As Boolean = Me.Parent IsNot Nothing AndAlso Me.Parent.GetType = GetType(SmartPanel)
 
             If mvarIsSmartPanel Then
                 mvarText = CType(Me.Parent, SmartPanel).PanelID
             Else
-                mvarText = TracingInfo(False, True)
+                mvarText = Me.Name
             End If
 
             Return mvarText
@@ -148,13 +148,13 @@ Partial Public MustInherit Class PivotGraph
             ' String.Empty. The same rule applies to the two checks below. mvarBoolean1 is always
             ' True, so each comparison just passes on the type test.
             mvarBoolean2 = mvarBoolean1 = (mvarOwner.GetType.BaseType Is GetType(PivotTable) OrElse mvarOwner.GetType Is GetType(PivotTable))
-            If mvarBoolean2 Then Return CType(mvarOwner, PivotTable).ReportID
+            If mvarBoolean2 Then Return CType(mvarOwner, PivotTable).PanelID
 
             mvarBoolean2 = mvarBoolean1 = (mvarOwner.GetType.BaseType Is GetType(SegmentationControl) OrElse mvarOwner.GetType Is GetType(SegmentationControl))
-            If mvarBoolean2 Then Return CType(mvarOwner, SegmentationControl).ReportID
+            If mvarBoolean2 Then Return CType(mvarOwner, SegmentationControl).PanelID
 
             mvarBoolean2 = mvarBoolean1 = (mvarOwner.GetType.BaseType Is GetType(RankTrendTable) OrElse mvarOwner.GetType Is GetType(RankTrendTable))
-            If mvarBoolean2 Then Return CType(mvarOwner, RankTrendTable).ReportID
+            If mvarBoolean2 Then Return CType(mvarOwner, RankTrendTable).PanelID
 
             Return String.Empty
         End Get
@@ -164,7 +164,7 @@ Partial Public MustInherit Class PivotGraph
         Get
             Dim mvarProperty As PivotProperty
 
-            mvarProperty = PivotGraphData.GetProperty("AxisYFormat")
+            mvarProperty = PivotProperties("AxisYFormat")
 
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
@@ -177,7 +177,7 @@ Partial Public MustInherit Class PivotGraph
             End If
         End Get
         Set(ByVal Value As Integer)
-            Call PivotGraphData.SetProperty("AxisYFormat", GetType(Integer), Value)
+            Call PivotProperties.SetProperty("AxisYFormat", GetType(Integer), Value)
         End Set
     End Property
 
@@ -185,7 +185,7 @@ Partial Public MustInherit Class PivotGraph
         Get
             Dim mvarProperty As PivotProperty
 
-            mvarProperty = PivotGraphData.GetProperty("AxisY2Format")
+            mvarProperty = PivotProperties("AxisY2Format")
 
             Dim mvarHasSessionData As Boolean = mvarProperty IsNot Nothing AndAlso mvarProperty.Value IsNot Nothing
 
@@ -196,7 +196,7 @@ Partial Public MustInherit Class PivotGraph
             End If
         End Get
         Set(ByVal Value As Integer)
-            Call PivotGraphData.SetProperty("AxisY2Format", GetType(Integer), Value)
+            Call PivotProperties.SetProperty("AxisY2Format", GetType(Integer), Value)
         End Set
     End Property
 
@@ -206,7 +206,7 @@ Partial Public MustInherit Class PivotGraph
             Dim mvarInterface As Type
             Dim mvarBoolean As Boolean
 
-            mvarForm = FormMain
+            mvarForm = FindForm()
 
             If mvarForm IsNot Nothing Then
                 ' The main form must implement ISuperToolTip. If it does not, or there is no main
@@ -234,7 +234,7 @@ Partial Public MustInherit Class PivotGraph
             Dim mvarInterface As Type
             Dim mvarBoolean As Boolean
 
-            mvarForm = FormMain
+            mvarForm = FindForm()
 
             If mvarForm IsNot Nothing Then
                 ' If there is no main form or it lacks ISuperToolTip, this returns Nothing.
@@ -259,7 +259,7 @@ Partial Public MustInherit Class PivotGraph
             Dim mvarInterface As Type
             Dim mvarBoolean As Boolean
 
-            mvarForm = FormMain
+            mvarForm = FindForm()
 
             If mvarForm IsNot Nothing Then
                 ' If there is no main form or it lacks ILicense, this reports LicenseEnum.None.

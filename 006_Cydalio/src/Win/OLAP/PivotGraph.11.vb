@@ -92,8 +92,8 @@ Partial Public MustInherit Class PivotGraph
 
         mvarType = New ReportSheetTypes
         mvarSheetType = New ReportSheetType("Sheet 1", MySolution)
-        mvarSheetType.SheetDirection = myDirection
-        mvarSheetType.SheetType = CType(1, ReportSheetTypeEnum)
+        mvarSheetType.Direction = myDirection
+        mvarSheetType.Type = CType(1, ReportSheetTypeEnum)
         mvarGroupType0 = New ReportGroupType("Group 1")
         mvarPanelType0 = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 1", CType(0, QueryUsageMode))
         ' The interface is looked up by its full name on the owner's runtime type. If the owner
@@ -102,19 +102,19 @@ Partial Public MustInherit Class PivotGraph
         mvarInterfaceType = mvarOwner.GetType.GetInterface(GetType(IQuery).ToString)
         mvarContained = mvarInterfaceType IsNot Nothing AndAlso mvarInterfaceType.IsInterface
         If mvarContained Then
-            mvarPanelType0.QueryType = CType(mvarOwner, IQuery).QueryType
+            mvarPanelType0.Type = CType(mvarOwner, IQuery).QueryType
             mvarPanelType0.QueryUsageMode = CType(mvarOwner, IQuery).QueryUsageMode
-            mvarPanelType0.Query = mvarOwner
+            mvarPanelType0.Tag = mvarOwner
         End If
         Select Case True
             ' Only the exact class or a direct subclass matches here. A type derived two levels
-            ' down falls through, and the first panel's ObjectKey stays unset.
+            ' down falls through, and the first panel's panel ID stays unset.
             Case mvarOwner.GetType.BaseType Is GetType(PivotTable) OrElse mvarOwner.GetType Is GetType(PivotTable)
-                mvarPanelType0.ObjectKey = CType(mvarOwner, PivotTable).ObjectKey
+                mvarPanelType0.PanelID = CType(mvarOwner, PivotTable).PanelID
             Case mvarOwner.GetType.BaseType Is GetType(SegmentationControl) OrElse mvarOwner.GetType Is GetType(SegmentationControl)
-                mvarPanelType0.ObjectKey = CType(mvarOwner, SegmentationControl).ObjectKey
+                mvarPanelType0.PanelID = CType(mvarOwner, SegmentationControl).PanelID
             Case mvarOwner.GetType.BaseType Is GetType(RankTrendTable) OrElse mvarOwner.GetType Is GetType(RankTrendTable)
-                mvarPanelType0.ObjectKey = CType(mvarOwner, RankTrendTable).ObjectKey
+                mvarPanelType0.PanelID = CType(mvarOwner, RankTrendTable).PanelID
         End Select
         mvarGroupType = New ReportGroupType("Group 2")
         mvarPanelType = New ReportPanelType(CType(1, QueryTypeEnum), Nothing, "PowerPanel 2", CType(0, QueryUsageMode))
@@ -122,17 +122,17 @@ Partial Public MustInherit Class PivotGraph
         ' the owner, and the second describes this graph.
         Me.PreparePivotGraphQuery(mvarPanelType.PanelID)
         ' Only a parent whose type is exactly SmartPanel counts. A subclass of SmartPanel leaves
-        ' the second panel's ObjectKey unset.
+        ' the second panel's panel ID unset.
         mvarContained = MyBase.Parent IsNot Nothing AndAlso MyBase.Parent.GetType Is GetType(SmartPanel)
         If mvarContained Then
-            mvarPanelType.ObjectKey = CType(MyBase.Parent, SmartPanel).ObjectKey
+            mvarPanelType.PanelID = CType(MyBase.Parent, SmartPanel).PanelID
         End If
         ' The layout is one sheet with two groups of one panel each, added with the owner's group
         ' first and this graph's group second.
-        mvarGroupType0.Panels.Add(mvarPanelType0)
-        mvarGroupType.Panels.Add(mvarPanelType)
-        mvarSheetType.Panels.Add(mvarGroupType0)
-        mvarSheetType.Panels.Add(mvarGroupType)
+        mvarGroupType0.ReportPanelTypes.Add(mvarPanelType0)
+        mvarGroupType.ReportPanelTypes.Add(mvarPanelType)
+        mvarSheetType.ReportGroupTypes.Add(mvarGroupType0)
+        mvarSheetType.ReportGroupTypes.Add(mvarGroupType)
         mvarType.Add(mvarSheetType)
 
         Return mvarType
@@ -252,13 +252,13 @@ Partial Public MustInherit Class PivotGraph
     Public Overridable Sub Remove() Implements IRemoveFromOwner.Remove
         Dim mvarNoGraphs As Boolean
 
-        ' There is nothing to detach when no query is attached or its Graphs list is already
-        ' empty.
-        mvarNoGraphs = Me.PivotGraphQuery Is Nothing
+        ' There is nothing to detach when the owner is not a pivot table or its graphs list is
+        ' already empty.
+        mvarNoGraphs = Me.PivotTable Is Nothing
         If Not mvarNoGraphs Then
-            mvarNoGraphs = Me.PivotGraphQuery.Graphs.Count <= 0
+            mvarNoGraphs = Me.PivotTable.PivotGraphs.Count <= 0
             If Not mvarNoGraphs Then
-                Me.PivotGraphQuery.Graphs.Remove(Me)
+                Me.PivotTable.PivotGraphs.Remove(Me)
             End If
         End If
 
@@ -277,17 +277,15 @@ Partial Public MustInherit Class PivotGraph
         ' chart instead of the previous series.
         ClearGraph()
         If CType(Me.PivotGraphData, PivotGraphData).Data Is Nothing Then Return
-        If CType(Me.PivotGraphData, PivotGraphData).Data.Count <= 0 Then Return
-        SetPivotGraph2DProperties()
-        ' Series are created before they are filled with data. RefreshGraph comes last, after
-        ' every other setting is applied.
-        SetSeries()
-        SetSeriesData()
-        SetAxisLabels()
-        SetLegend()
-        SetColorSchema()
-        SetToolTips()
-        RefreshGraph()
+        If CType(Me.PivotGraphData, PivotGraphData).Data.Length <= 0 Then Return
+        SetGraphProperties()
+        ' Series are created and filled with data, then the axes and styles are set. The redraw
+        ' comes last, after every other setting is applied.
+        SetGraphData()
+        SetAxisXForGraph()
+        SetAxisYForGraph()
+        SetStylesForGraph()
+        Refresh()
     End Sub
 #End Region
 

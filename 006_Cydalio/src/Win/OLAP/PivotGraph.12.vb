@@ -84,7 +84,7 @@ Partial Public MustInherit Class PivotGraph
                 ' When there are fewer legend entries than rows, the extra series keep their
                 ' default labels.
                 If iSeries <= PivotGraphData.Legends.Count Then
-                    dataSeries.Label = CStr(PivotGraphData.Legends(iSeries - 1))
+                    dataSeries.Label = PivotGraphData.Legends(iSeries - 1).Value
                 End If
             Next
 
@@ -132,7 +132,7 @@ Partial Public MustInherit Class PivotGraph
                 dataSeries2.Y1.CopyDataIn(y1Points2)
 
                 If iSeries2 <= PivotGraphData.Legends2.Count Then
-                    dataSeries2.Label = CStr(PivotGraphData.Legends2(iSeries2 - 1))
+                    dataSeries2.Label = PivotGraphData.Legends2(iSeries2 - 1).Value
                 End If
             Next
 

@@ -16,7 +16,7 @@ Partial Public MustInherit Class PivotGraph
     ''' <remarks></remarks>
     Protected Overridable Sub SetAxisXForGraph()
         ' Only this graph type uses generated "Node n" labels instead of the data's labels.
-        Dim blnMultipleDataSeries As Boolean = (Me.CurrentMemberNode = CurrentMemberGraphType.MultipleDataSerie)
+        Dim blnMultipleDataSeries As Boolean = (Me.Type = CurrentMemberGraphType.MultipleDataSerie)
         If blnMultipleDataSeries Then
             Dim axis As Axis = Me.ChartArea.AxisX
             axis.AnnotationMethod = AnnotationMethodEnum.ValueLabels
@@ -33,7 +33,7 @@ Partial Public MustInherit Class PivotGraph
             axis.ValueLabels.Clear()
             axis.Min = 0
             ' With zero DataPoints the loop adds no labels.
-            For index As Integer = 0 To DirectCast(Data, PivotGraphData).DataPoints - 1
+            For index As Integer = 0 To Me.PivotGraphData.DataPoints - 1
                 Dim longLabel As ValueLabel = axis.ValueLabels.AddNewLabel()
                 longLabel.NumericValue = index + 1
                 longLabel.Text = "Node " & (index + 1).ToString()
@@ -56,20 +56,20 @@ Partial Public MustInherit Class PivotGraph
             Dim blnDisplayDataLabels As Boolean = False
             ' With null or empty DataLabels, no value labels are added, but the scroll bar is
             ' still set up.
-            If DirectCast(Data, PivotGraphData).DataLabels IsNot Nothing AndAlso _
-                DirectCast(Data, PivotGraphData).DataLabels.Count > 0 Then
+            If Me.PivotGraphData.DataLabels IsNot Nothing AndAlso _
+                Me.PivotGraphData.DataLabels.Count > 0 Then
                 blnDisplayDataLabels = True
             End If
             If blnDisplayDataLabels Then
-                For i As Integer = 0 To DirectCast(Data, PivotGraphData).DataPoints - 1
+                For i As Integer = 0 To Me.PivotGraphData.DataPoints - 1
                     ' Points beyond the end of DataLabels get no label, and labels beyond
                     ' DataPoints are ignored.
-                    If i < DirectCast(Data, PivotGraphData).DataLabels.Count Then
+                    If i < Me.PivotGraphData.DataLabels.Count Then
                         Dim valueLabel As ValueLabel = dataIndexAxis.ValueLabels.AddNewLabel()
                         ' Points sit at x = i + 1, so labels are 1-based to match the scroll and
                         ' axis ranges.
                         valueLabel.NumericValue = i + 1
-                        valueLabel.Text = CStr(DirectCast(Data, PivotGraphData).DataLabels(i))
+                        valueLabel.Text = Me.PivotGraphData.DataLabels(i).Value
                     End If
                 Next
             End If
@@ -78,7 +78,7 @@ Partial Public MustInherit Class PivotGraph
             dataIndexAxis.ScrollBar.Buttons = AxisScrollBarButtonFlags.ScrollButtons Or AxisScrollBarButtonFlags.ZoomButtons
             ' The scroll range of 0 to DataPoints + 1 leaves one unit beyond each 1-based point.
             ' For 5 points it runs from 0 to 6.
-            dataIndexAxis.ScrollBar.Max = DirectCast(Data, PivotGraphData).DataPoints + 1
+            dataIndexAxis.ScrollBar.Max = Me.PivotGraphData.DataPoints + 1
             dataIndexAxis.ScrollBar.Min = 0
             dataIndexAxis.ScrollBar.Scale = 1
             dataIndexAxis.ScrollBar.Size = 10
@@ -90,19 +90,19 @@ Partial Public MustInherit Class PivotGraph
                 dataIndexAxis.AutoMin = False
                 dataIndexAxis.AutoMax = False
                 dataIndexAxis.Min = 0.5
-                dataIndexAxis.Max = DirectCast(Data, PivotGraphData).DataPoints + 0.5F
+                dataIndexAxis.Max = Me.PivotGraphData.DataPoints + 0.5F
             End If
             If Me.ChartGroups.Group0.ChartType = Chart2DTypeEnum.XYPlot Then
                 dataIndexAxis.AutoMin = False
                 dataIndexAxis.AutoMax = False
                 dataIndexAxis.Min = 0.5
-                dataIndexAxis.Max = DirectCast(Data, PivotGraphData).DataPoints + 0.5F
+                dataIndexAxis.Max = Me.PivotGraphData.DataPoints + 0.5F
             End If
             If Me.ChartGroups.Group0.ChartType = Chart2DTypeEnum.Step Then
                 dataIndexAxis.AutoMin = False
                 dataIndexAxis.AutoMax = False
                 dataIndexAxis.Min = 0.5
-                dataIndexAxis.Max = DirectCast(Data, PivotGraphData).DataPoints + 0.5F
+                dataIndexAxis.Max = Me.PivotGraphData.DataPoints + 0.5F
             End If
             dataIndexAxis = Nothing
         End If

@@ -28,9 +28,7 @@ Namespace Win.OLAP
             ' Any exception stops the placement silently, and labels already added stay on the
             ' chart.
             Try
-                ' Without a panel, solution, chart group or settings, no labels are touched.
-                If MyPanel Is Nothing Then Exit Sub
-                If MyPanel.MySolution Is Nothing Then Exit Sub
+                ' Without a chart group or settings, no labels are touched.
                 If ChartGroups Is Nothing Then Exit Sub
                 If ChartGroups.Group0 Is Nothing Then Exit Sub
                 If PivotGraphSetting Is Nothing Then Exit Sub
@@ -39,7 +37,7 @@ Namespace Win.OLAP
                 ' also removes labels drawn earlier.
                 ChartLabels.LabelsCollection.Clear()
 
-                If Not PivotGraphSetting.PivotGraphChartLabel.DataLabel.Visible Then Exit Sub
+                If Not PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty.Enabled Then Exit Sub
 
                 Total = 0
                 ' This edits the chart's default label style, so every label added after it shares

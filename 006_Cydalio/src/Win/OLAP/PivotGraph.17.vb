@@ -41,9 +41,9 @@ Partial Public MustInherit Class PivotGraph
 
                 MyList = Me.ChartGroups.Group0
                 myGraphType = Me.Graph2dType
-                ' In row mode the second group and its graph type are used. Otherwise the first
+                ' With the Y2 axis selected the second group and its graph type are used. Otherwise the first
                 ' group and its graph type are used.
-                If Me.IsRows Then
+                If Me.IsAxisY2Selected Then
                     MyList = Me.ChartGroups.Group1
                     myGraphType = Me.Graph2dType2
                 End If
@@ -142,7 +142,7 @@ Partial Public MustInherit Class PivotGraph
 
                 MyList = Me.ChartGroups.Group0
                 myGraphType = Me.Graph2dType
-                If Me.IsRows Then
+                If Me.IsAxisY2Selected Then
                     MyList = Me.ChartGroups.Group1
                     myGraphType = Me.Graph2dType2
                 End If

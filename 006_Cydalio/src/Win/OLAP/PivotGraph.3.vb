@@ -23,20 +23,20 @@ Namespace Win.OLAP
             Try
                 Dim MyChartGroup As C1.Win.C1Chart.ChartGroup
 
-                ' Chart group 0 pairs with data group 1 and the primary graph type.
+                ' Chart group 0 pairs with the first data series settings and the primary graph type.
                 MyChartGroup = CType(Me.ChartGroups.Group0, C1.Win.C1Chart.ChartGroup)
 
-                MyGroup = CType(Me.PivotGraphData.ChartData.Group1, Graph.PivotGraphChartDataSeries)
+                MyGroup = Me.PivotGraphSetting.PivotGraphChart.ChartDataSeries0
                 Me.SetStylesForGraph(MyChartGroup, MyGroup, Me.Graph2dType)
 
-                HasSecondaryGraph = Me.HasSecondaryGraph
+                HasSecondaryGraph = Me.SecondaryMeasures.Count > 0
 
-                ' Chart group 1 is styled from data group 2 with the second graph type, only when
+                ' Chart group 1 is styled from the second data series settings with the second graph type, only when
                 ' a secondary graph exists.
                 If HasSecondaryGraph = True Then
                     MyChartGroup = CType(Me.ChartGroups.Group1, C1.Win.C1Chart.ChartGroup)
 
-                    MyGroup = CType(Me.PivotGraphData.ChartData.Group2, Graph.PivotGraphChartDataSeries)
+                    MyGroup = Me.PivotGraphSetting.PivotGraphChart.ChartDataSeries1
                     Me.SetStylesForGraph(MyChartGroup, MyGroup, Me.Graph2dType2)
                 End If
 
@@ -77,15 +77,15 @@ Namespace Win.OLAP
                             End If
 
                             If .FillStyle.FillType = C1.Win.C1Chart.FillTypeEnum.Hatch Then
-                                .FillStyle.HatchStyle = CType(MySeries.PatternStyle, C1.Win.C1Chart.HatchStyleEnum)
+                                .FillStyle.HatchStyle = CType(MySeries.HatchStyle, C1.Win.C1Chart.HatchStyleEnum)
                             End If
 
                             .LineStyle.Color = MySeries.outline
-                            .LineStyle.Pattern = CType(MySeries.LineStyle, C1.Win.C1Chart.LinePatternEnum)
-                            .LineStyle.Thickness = MySeries.LineThickness
+                            .LineStyle.Pattern = CType(MySeries.LinePattern, C1.Win.C1Chart.LinePatternEnum)
+                            .LineStyle.Thickness = MySeries.Thickness
                             .SymbolStyle.Color = MySeries.SymbolColor
-                            .SymbolStyle.Shape = CType(MySeries.SymbolShape, C1.Win.C1Chart.SymbolShapeEnum)
-                            .SymbolStyle.Size = MySeries.SymbolSize
+                            .SymbolStyle.Shape = CType(MySeries.MarkerStyle, C1.Win.C1Chart.SymbolShapeEnum)
+                            .SymbolStyle.Size = MySeries.Size
 
                             ' These overrides run after the saved values are copied, so the graph
                             ' kind wins: line and area graphs show no symbols, scatter graphs draw

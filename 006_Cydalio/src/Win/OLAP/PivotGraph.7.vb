@@ -20,7 +20,7 @@ Namespace Win.OLAP
 #Region " Me.FindAxisYMaxValue() "
 
         ''' <summary>
-        ''' Sets StackedMaxY, MaxY and MinY on PivotData from the cells of Data, where rows are
+        ''' Sets StackedMaxY, MaxY and MinY on PivotGraphData from the cells of Data, where rows are
         ''' dimension 0 and columns are dimension 1.
         ''' </summary>
         Protected Overridable Sub FindAxisYMaxValue()
@@ -41,25 +41,25 @@ Namespace Win.OLAP
             ldbl_j = 1.0E+30
 
             Try
-                Dim iNRows As Integer = Me.PivotData.Data.GetUpperBound(0) - Me.PivotData.Data.GetLowerBound(0) + 1
-                iNCols = Me.PivotData.Data.GetUpperBound(1) - Me.PivotData.Data.GetLowerBound(1) + 1
+                Dim iNRows As Integer = Me.PivotGraphData.Data.GetUpperBound(0) - Me.PivotGraphData.Data.GetLowerBound(0) + 1
+                iNCols = Me.PivotGraphData.Data.GetUpperBound(1) - Me.PivotGraphData.Data.GetLowerBound(1) + 1
 
                 ReDim ldblAxStacked(iNCols - 1)
                 ReDim ldblAxStackedN(iNCols - 1)
 
-                For li_col_i = Me.PivotData.Data.GetLowerBound(1) To Me.PivotData.Data.GetUpperBound(1)
+                For li_col_i = Me.PivotGraphData.Data.GetLowerBound(1) To Me.PivotGraphData.Data.GetUpperBound(1)
                     ' Column li_col_i is stored at li_col_i - 1, so Data's column lower bound must
                     ' be 1 for these arrays to line up.
                     ldblAxStacked(li_col_i - 1) = 0
                     ldblAxStackedN(li_col_i - 1) = 0
-                    For li_row_i = Me.PivotData.Data.GetLowerBound(0) To Me.PivotData.Data.GetUpperBound(0)
+                    For li_row_i = Me.PivotGraphData.Data.GetLowerBound(0) To Me.PivotGraphData.Data.GetUpperBound(0)
                         ' Positive and negative cells are summed apart, as stacked bars grow up
                         ' and down from zero separately.
-                        If CDbl(Me.PivotData.Data(li_row_i, li_col_i)) >= 0 Then
-                            ldblAxStacked(li_col_i - 1) += CDbl(Me.PivotData.Data(li_row_i, li_col_i))
+                        If CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) >= 0 Then
+                            ldblAxStacked(li_col_i - 1) += CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i))
                         End If
-                        If CDbl(Me.PivotData.Data(li_row_i, li_col_i)) < 0 Then
-                            ldblAxStackedN(li_col_i - 1) += CDbl(Me.PivotData.Data(li_row_i, li_col_i))
+                        If CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) < 0 Then
+                            ldblAxStackedN(li_col_i - 1) += CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i))
                         End If
                     Next
                 Next
@@ -73,31 +73,31 @@ Namespace Win.OLAP
                 Next
                 ' Highest positive stack plus a 10% margin, e.g. cells 40, 60, -30 give a stack of
                 ' 100 and 110.
-                Me.PivotData.StackedMaxY = ldbl_i * 1.1
+                Me.PivotGraphData.StackedMaxY = ldbl_i * 1.1
 
                 ReDim ldblAx(iNCols - 1)
                 ReDim ldblAxMin(iNCols - 1)
 
-                For li_col_i = Me.PivotData.Data.GetLowerBound(1) To Me.PivotData.Data.GetUpperBound(1)
+                For li_col_i = Me.PivotGraphData.Data.GetLowerBound(1) To Me.PivotGraphData.Data.GetUpperBound(1)
                     ldbl_j = 1.0E+30
                     ldbl_i = -1.0E+30
                     ldblAx(li_col_i - 1) = 0
                     ldblAxMin(li_col_i - 1) = 0
-                    For li_row_i = Me.PivotData.Data.GetLowerBound(0) To Me.PivotData.Data.GetUpperBound(0)
-                        If ldbl_j > CDbl(Me.PivotData.Data(li_row_i, li_col_i)) Then
-                            ldbl_j = CDbl(Me.PivotData.Data(li_row_i, li_col_i))
+                    For li_row_i = Me.PivotGraphData.Data.GetLowerBound(0) To Me.PivotGraphData.Data.GetUpperBound(0)
+                        If ldbl_j > CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
+                            ldbl_j = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i))
                         End If
-                        If ldbl_i < CDbl(Me.PivotData.Data(li_row_i, li_col_i)) Then
-                            ldbl_i = CDbl(Me.PivotData.Data(li_row_i, li_col_i))
+                        If ldbl_i < CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
+                            ldbl_i = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i))
                         End If
                     Next
                     ' Stores the column's lowest and highest cell; a column with no rows keeps 0
                     ' for both.
-                    For li_row_i = Me.PivotData.Data.GetLowerBound(0) To Me.PivotData.Data.GetUpperBound(0)
-                        If ldbl_j = CDbl(Me.PivotData.Data(li_row_i, li_col_i)) Then
+                    For li_row_i = Me.PivotGraphData.Data.GetLowerBound(0) To Me.PivotGraphData.Data.GetUpperBound(0)
+                        If ldbl_j = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
                             ldblAxMin(li_col_i - 1) = ldbl_j
                         End If
-                        If ldbl_i = CDbl(Me.PivotData.Data(li_row_i, li_col_i)) Then
+                        If ldbl_i = CDbl(Me.PivotGraphData.Data(li_row_i, li_col_i)) Then
                             ldblAx(li_col_i - 1) = ldbl_i
                         End If
                     Next
@@ -117,23 +117,23 @@ Namespace Win.OLAP
                 Next
 
                 ' Highest single cell plus 10%, e.g. 200 gives 220.
-                Me.PivotData.MaxY = ldbl_i * 1.1
+                Me.PivotGraphData.MaxY = ldbl_i * 1.1
 
                 ' With no negative cell the axis starts at zero.
                 If ldbl_j < 0 Then
-                    Me.PivotData.MinY = ldbl_j
+                    Me.PivotGraphData.MinY = ldbl_j
                     ' The deepest negative stack can lie below the lowest single cell, e.g. -30
                     ' and -50 in one column give -80, then -88 after the margin.
                     If (ldblAxStackedN IsNot Nothing) AndAlso (ldblAxStackedN.Length > 0) Then
                         For li_col_i = ldblAxStackedN.GetLowerBound(0) To ldblAxStackedN.GetUpperBound(0)
-                            If Me.PivotData.MinY > ldblAxStackedN(li_col_i) Then
-                                Me.PivotData.MinY = ldblAxStackedN(li_col_i)
+                            If Me.PivotGraphData.MinY > ldblAxStackedN(li_col_i) Then
+                                Me.PivotGraphData.MinY = ldblAxStackedN(li_col_i)
                             End If
                         Next
                     End If
-                    Me.PivotData.MinY = Me.PivotData.MinY * 1.1
+                    Me.PivotGraphData.MinY = Me.PivotGraphData.MinY * 1.1
                 Else
-                    Me.PivotData.MinY = 0
+                    Me.PivotGraphData.MinY = 0
                 End If
             Catch ex As Exception
 

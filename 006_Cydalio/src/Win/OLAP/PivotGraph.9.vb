@@ -34,8 +34,8 @@ Namespace Win.OLAP
             ' Owner and type are stored before Init so they are already set when it runs.
             mvarOwner = MyOwner
             mvarType = MyType
-            Init()
-            InitStyles()
+            SetDefaultProperties()
+            SetStylesForGraph()
             ' The Y2-Axis starts unselected, so the first Graph2dType set after construction
             ' changes the primary type.
             mvarAxisY2Selected = False
@@ -72,38 +72,9 @@ Namespace Win.OLAP
             End Set
         End Property
 
-        Public ReadOnly Property IsAxisXAvailable() As Boolean
-            Get
-                ' Owners that are not a PivotTable, such as a RankTrendTable or
-                ' SegmentationControl, always give False here.
-                If Me.PivotTable Is Nothing Then
-                    Return False
-                ElseIf Me.PivotTable.RowSet Is Nothing Then
-                    Return False
-                Else
-                    Return True
-                End If
-            End Get
-        End Property
-
-        Public ReadOnly Property IsAxisYAvailable() As Boolean
-            Get
-                ' As with the X-axis, only a PivotTable owner with a column set counts.
-                If Me.PivotTable Is Nothing Then
-                    Return False
-                ElseIf Me.PivotTable.ColumnSet Is Nothing Then
-                    Return False
-                Else
-                    Return True
-                End If
-            End Get
-        End Property
-
         Public ReadOnly Property IsAxisY2Available() As Boolean
             Get
                 If Me.PivotTable Is Nothing Then
-                    Return False
-                ElseIf Me.PivotTable.MemberViewAddin Is Nothing Then
                     Return False
                 ElseIf Me.ChartGroups Is Nothing Then
                     Return False
@@ -112,9 +83,8 @@ Namespace Win.OLAP
                 ElseIf Me.ChartGroups.Group0.ChartData Is Nothing Then
                     Return False
                 Else
-                    ' Both conditions are needed: the member view add-in must be active and the
-                    ' primary group must already hold at least one series.
-                    Return Me.PivotTable.MemberViewAddin.Active AndAlso Me.ChartGroups.Group0.ChartData.SeriesList.Count > 0
+                    ' The primary group must already hold at least one series.
+                    Return Me.ChartGroups.Group0.ChartData.SeriesList.Count > 0
                 End If
             End Get
         End Property
@@ -160,14 +130,14 @@ Namespace Win.OLAP
                 If IsAxisY2Selected Then
                     If mvarGraph2dType2 <> MyValue Then
                         mvarGraph2dType2 = MyValue
-                        InitStyles()
+                        SetStylesForGraph()
                     End If
                 Else
-                    ' InitStyles runs only when the stored type actually changes, so repeated sets
+                    ' The chart is restyled only when the stored type actually changes, so repeated sets
                     ' of the same value do not restyle the chart.
                     If mvarGraph2dType <> MyValue Then
                         mvarGraph2dType = MyValue
-                        InitStyles()
+                        SetStylesForGraph()
                     End If
                 End If
             End Set
@@ -291,7 +261,7 @@ Namespace Win.OLAP
             Set(ByVal Value As CVStrings)
                 ' The measures are kept in PivotProperties under the "PivotMeasures" key rather
                 ' than in a field, and the getter reads from that same key.
-                PivotProperties.Add("PivotMeasures", GetType(CVStrings), Value)
+                PivotProperties.SetProperty("PivotMeasures", GetType(CVStrings), Value)
             End Set
         End Property
 

@@ -217,11 +217,11 @@ Partial Public MustInherit Class RankTrendTable
 
         Dim MyStyle As CellStyle
 
-        ' With no style set there is nothing to apply, and RefreshStyle is not called.
+        ' With no style set there is nothing to apply, and the grid is not redrawn.
         If MyPivotTableStyles Is Nothing Then Exit Sub
 
         ' The first exception ends the loop, but entries already applied stay in place and
-        ' RefreshStyle below still runs.
+        ' the redraw below still runs.
         Try
             'Style
             If Not MyPivotTableStyles.PivotStyles Is Nothing _
@@ -230,8 +230,8 @@ Partial Public MustInherit Class RankTrendTable
                 For Each MyPivotTableStyle In MyPivotTableStyles.PivotStyles
 
                     ' An entry is used only when it has a style string that HasStyle accepts.
-                    If Not MyPivotTableStyle.Style Is Nothing _
-                            AndAlso Me.HasStyle(MyPivotTableStyle.Style.ToString) Then
+                    If Not MyPivotTableStyle.Value Is Nothing _
+                            AndAlso Me.HasStyle(MyPivotTableStyle.Value.ToString) Then
 
                         ' MyDefault is only checked for existence. A saved entry can replace a
                         ' style name already in PivotStyles and Styles, but it never adds a new
@@ -246,9 +246,9 @@ Partial Public MustInherit Class RankTrendTable
                             ' The grid's CellStyle is changed in place. Its full BuildString is
                             ' then stored, so PivotStyles holds the resulting definition rather
                             ' than the saved text.
-                            MyStyle.ParseString(MyPivotTableStyle.Style.ToString)
+                            MyStyle.ParseString(MyPivotTableStyle.Value.ToString)
 
-                            Me.PivotStyles.Add(MyPivotTableStyle.Name, GetType(String), MyStyle.BuildString)
+                            Me.PivotStyles.SetProperty(MyPivotTableStyle.Name, GetType(String), MyStyle.BuildString)
 
                         End If
 
@@ -263,7 +263,7 @@ Partial Public MustInherit Class RankTrendTable
         End Try
 
         'Refresh the style
-        RefreshStyle()
+        Me.Refresh()
 
     End Sub
 
@@ -282,7 +282,7 @@ Partial Public MustInherit Class RankTrendTable
         Dim MyHasItem As Boolean
 
         ' Each of the six grid styles is handled only if the grid has it. An exception in one
-        ' skips those after it, while RefreshStyle still runs.
+        ' skips those after it, while the grid is still redrawn.
         Try
             'Fixed Row Header Style
             MyHasItem = Not Me.Styles("FixedRowHeaderStyle") Is Nothing
@@ -291,11 +291,11 @@ Partial Public MustInherit Class RankTrendTable
                 MyRowAxis = Me.Styles("FixedRowHeaderStyle")
 
                 'Row axis
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxis, MyRowAxis)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxis, MyRowAxis)
 
-                ' BuildString comes after SetPivotTableStyle, so the stored string includes
+                ' BuildString comes after the style is set, so the stored string includes
                 ' whatever that call set on the style.
-                Me.PivotStyles.Add("FixedRowHeaderStyle", GetType(String), MyRowAxis.BuildString)
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), MyRowAxis.BuildString)
 
             End If
 
@@ -307,9 +307,9 @@ Partial Public MustInherit Class RankTrendTable
 
                 ' The parent header styles take the total keys: the row parent uses
                 ' Style_RowAxisTotal and the column parent uses Style_ColumnAxisTotal.
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxisTotal, MyRowTotalAxis)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_RowAxisTotal, MyRowTotalAxis)
 
-                Me.PivotStyles.Add("FixedRowHeaderStyleParent", GetType(String), MyRowTotalAxis.BuildString)
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleParent", GetType(String), MyRowTotalAxis.BuildString)
 
             End If
 
@@ -319,9 +319,9 @@ Partial Public MustInherit Class RankTrendTable
 
                 MyColumnAxis = Me.Styles("FixedColumnHeaderStyle")
 
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxis, MyColumnAxis)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxis, MyColumnAxis)
 
-                Me.PivotStyles.Add("FixedColumnHeaderStyle", GetType(String), MyColumnAxis.BuildString)
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), MyColumnAxis.BuildString)
 
             End If
 
@@ -331,9 +331,9 @@ Partial Public MustInherit Class RankTrendTable
 
                 MyColumnAxisParent = Me.Styles("FixedColumnHeaderStyleParent")
 
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxisTotal, MyColumnAxisParent)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_ColumnAxisTotal, MyColumnAxisParent)
 
-                Me.PivotStyles.Add("FixedColumnHeaderStyleParent", GetType(String), MyColumnAxisParent.BuildString)
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleParent", GetType(String), MyColumnAxisParent.BuildString)
 
             End If
 
@@ -343,9 +343,9 @@ Partial Public MustInherit Class RankTrendTable
 
                 MyData = Me.Styles("DataStyle")
 
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_DataCells, MyData)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_DataCells, MyData)
 
-                Me.PivotStyles.Add("DataStyle", GetType(String), MyData.BuildString)
+                Me.PivotStyles.SetProperty("DataStyle", GetType(String), MyData.BuildString)
 
             End If
 
@@ -357,9 +357,9 @@ Partial Public MustInherit Class RankTrendTable
 
                 ' Sum cells take Style_DataSum, separate from the Style_DataCells key used for
                 ' ordinary data cells.
-                SetPivotTableStyle(MyPivotTableStyles, PivotTableStyles.Style_DataSum, MySum)
+                SetSelectedStyle(MyPivotTableStyles, PivotTableStyles.Style_DataSum, MySum)
 
-                Me.PivotStyles.Add("DataSumStyle", GetType(String), MySum.BuildString)
+                Me.PivotStyles.SetProperty("DataSumStyle", GetType(String), MySum.BuildString)
 
             End If
 
@@ -368,7 +368,7 @@ Partial Public MustInherit Class RankTrendTable
         End Try
 
         'Refresh the style
-        RefreshStyle()
+        Me.Refresh()
 
     End Sub
 

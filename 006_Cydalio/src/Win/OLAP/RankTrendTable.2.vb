@@ -31,21 +31,21 @@ Partial Public MustInherit Class RankTrendTable
 
     Public Sub MoveFirst() Implements IQueryHistory.MoveFirst
         ' With one entry or none there is nowhere to move.
-        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        If Me.PivotHistories.Count <= 1 Then Exit Sub
         ' The flag stays False after a successful step and is set back to True on every early exit
         ' or failure.
         mvarHistoryOn = False
 
         Try
-            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(0)
+            Dim mvarPivotHistory As PivotHistory = Me.PivotHistories(0)
             If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
-            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
+            If mvarPivotHistory.Tag Is Nothing Then mvarHistoryOn = True : Exit Sub
 
-            mvarCurrentHistoryIndex = mvarPivotHistory.Id
-            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
-                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
-                Me.ShowChart()
+            mvarCurrentHistoryIndex = mvarPivotHistory.Index
+            If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
             End If
@@ -55,22 +55,22 @@ Partial Public MustInherit Class RankTrendTable
     End Sub
 
     Public Sub MovePrevious() Implements IQueryHistory.MovePrevious
-        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        If Me.PivotHistories.Count <= 1 Then Exit Sub
         mvarHistoryOn = False
 
         Try
             ' Ids are one-based list positions, so the entry before Id 3 sits at list index 1,
             ' hence minus two. At Id 1 the index is -1, the lookup throws and the catch restores
             ' the flag.
-            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(mvarCurrentHistoryIndex - 2)
+            Dim mvarPivotHistory As PivotHistory = Me.PivotHistories(mvarCurrentHistoryIndex - 2)
             If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
-            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
-            mvarCurrentHistoryIndex = mvarPivotHistory.Id
-            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
-                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
-                Dim mvarHistoryRSData As RSData = CType(mvarPivotHistory.Source, RSData)
+            If mvarPivotHistory.Tag Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Index
+            If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
+                Dim mvarHistoryRSData As RSData = CType(mvarPivotHistory.Tag, RSData)
                 mvarRSData = CType(mvarHistoryRSData.Clone, RSData)
-                Me.ShowChart()
+                Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
             End If
@@ -80,20 +80,20 @@ Partial Public MustInherit Class RankTrendTable
     End Sub
 
     Public Sub MoveNext() Implements IQueryHistory.MoveNext
-        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        If Me.PivotHistories.Count <= 1 Then Exit Sub
         mvarHistoryOn = False
 
         Try
             ' The next entry's list index equals the current Id: from Id 3, index 3 holds Id 4.
             ' Past the end the lookup throws and the catch restores the flag.
-            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(mvarCurrentHistoryIndex)
+            Dim mvarPivotHistory As PivotHistory = Me.PivotHistories(mvarCurrentHistoryIndex)
             If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
-            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
-            mvarCurrentHistoryIndex = mvarPivotHistory.Id
-            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
-                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
-                Me.ShowChart()
+            If mvarPivotHistory.Tag Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Index
+            If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
             End If
@@ -103,18 +103,18 @@ Partial Public MustInherit Class RankTrendTable
     End Sub
 
     Public Sub MoveLast() Implements IQueryHistory.MoveLast
-        If Pivots(PivotName(Me.Name)).History.List.Count <= 1 Then Exit Sub
+        If Me.PivotHistories.Count <= 1 Then Exit Sub
         mvarHistoryOn = False
 
         Try
-            Dim mvarPivotHistory As PivotHistory = Pivots(PivotName(Me.Name)).History.List(Pivots(PivotName(Me.Name)).History.List.Count - 1)
+            Dim mvarPivotHistory As PivotHistory = Me.PivotHistories(Me.PivotHistories.Count - 1)
             If mvarPivotHistory Is Nothing Then mvarHistoryOn = True : Exit Sub
-            If mvarPivotHistory.Source Is Nothing Then mvarHistoryOn = True : Exit Sub
-            mvarCurrentHistoryIndex = mvarPivotHistory.Id
-            If mvarPivotHistory.Source.GetType Is GetType(RSData) Then
-                If mvarPivotHistory.Sender IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.Sender, DataSource)
-                mvarRSData = CType(CType(mvarPivotHistory.Source, RSData).Clone, RSData)
-                Me.ShowChart()
+            If mvarPivotHistory.Tag Is Nothing Then mvarHistoryOn = True : Exit Sub
+            mvarCurrentHistoryIndex = mvarPivotHistory.Index
+            If mvarPivotHistory.Tag.GetType Is GetType(RSData) Then
+                If mvarPivotHistory.DataSource IsNot Nothing Then mvarDataSource = CType(mvarPivotHistory.DataSource, DataSource)
+                mvarRSData = CType(CType(mvarPivotHistory.Tag, RSData).Clone, RSData)
+                Me.ExecuteInternally()
             Else
                 mvarHistoryOn = True
             End If
@@ -131,12 +131,12 @@ Partial Public MustInherit Class RankTrendTable
         Dim I As Integer
         Dim mvarHistoryTouristBus As ArrayList
 
-        If mvarCurrentHistoryIndex < Pivots(PivotName(Me.Name)).History.List.Count AndAlso Pivots(PivotName(Me.Name)).History.List.Count > 1 Then
+        If mvarCurrentHistoryIndex < Me.PivotHistories.Count AndAlso Me.PivotHistories.Count > 1 Then
             mvarHistoryTouristBus = New ArrayList
             ' With five entries and current Id 3, list indices 3 and 4 (Ids 4 and 5) are
             ' collected.
-            For I = mvarCurrentHistoryIndex To Pivots(PivotName(Me.Name)).History.List.Count - 1
-                mvarHistoryTouristBus.Add(Pivots(PivotName(Me.Name)).History.List.Item(I))
+            For I = mvarCurrentHistoryIndex To Me.PivotHistories.Count - 1
+                mvarHistoryTouristBus.Add(Me.PivotHistories.Item(I))
             Next
             If mvarHistoryTouristBus.Count > 0 Then
                 'History is Cleared
@@ -144,36 +144,13 @@ Partial Public MustInherit Class RankTrendTable
                     ' Items are removed by reference from a separate list, since removing by index
                     ' while walking the live list would shift the later entries.
                     For I = 0 To mvarHistoryTouristBus.Count - 1
-                        Pivots(PivotName(Me.Name)).History.List.Remove(mvarHistoryTouristBus.Item(I))
+                        Me.PivotHistories.Remove(mvarHistoryTouristBus.Item(I))
                     Next
                 Catch ex As Exception
                 End Try
             End If
         End If
     End Sub
-    Private Sub RunHistory()
-        Try
-            If Pivots(PivotName(Me.Name)).History.List Is Nothing Then
-                ' Without a list, recording is switched off.
-                mvarHistoryOn = False
-            Else
-                Select Case Pivots(PivotName(Me.Name)).History.Mode
-                    Case HistoryModeEnum.Vanilla
-                        ' The new entry takes the next Id, which keeps each Id equal to its list
-                        ' position plus one. MovePrevious and MoveNext rely on this.
-                        Pivots(PivotName(Me.Name)).History.List.Add(New PivotHistory(Id:=mvarCurrentHistoryIndex + 1, Source:=Me.RSData.Clone, Actor:=stCurrentUser, Sender:=Me.DataSource))
-                    Case HistoryModeEnum.Macro
-                        ' The exception is swallowed below, so Macro mode adds nothing and does
-                        ' not advance the index.
-                        Throw New Exception(cnstNotImplemented)
-                    Case Else
-                End Select
-                mvarCurrentHistoryIndex += 1
-            End If
-        Catch ex As Exception
-        End Try
-    End Sub
-
 #End Region '------- History
 
 #End Region

@@ -83,7 +83,7 @@ Namespace Win.OLAP
                 ' Storing the BuildString result means the next call takes the ParseString branch
                 ' and gives the same look. Edits to this saved string are what change the style
                 ' from then on.
-                Me.PivotStyles.Add("FixedRowHeaderStyle", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("FixedRowHeaderStyle")
                 ' The saved string alone defines the style. None of the default settings above are
@@ -106,7 +106,7 @@ Namespace Win.OLAP
                 style.Border.Direction = BorderDirEnum.Horizontal
                 style.Border.Style = BorderStyleEnum.Flat
                 style.Border.Width = 1
-                Me.PivotStyles.Add("FixedColumnHeaderStyle", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("FixedColumnHeaderStyle")
                 style.ParseString(CStr(pStyle.Value))
@@ -127,7 +127,7 @@ Namespace Win.OLAP
                 style.Border.Direction = BorderDirEnum.Horizontal
                 style.Border.Style = BorderStyleEnum.Flat
                 style.Border.Width = 1
-                Me.PivotStyles.Add("DataStyle", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyle", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyle")
                 style.ParseString(CStr(pStyle.Value))
@@ -148,7 +148,7 @@ Namespace Win.OLAP
                 style.Border.Direction = BorderDirEnum.Horizontal
                 style.Border.Style = BorderStyleEnum.Flat
                 style.Border.Width = 1
-                Me.PivotStyles.Add("FixedRowHeaderStyleLine", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleLine", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("FixedRowHeaderStyleLine")
                 style.ParseString(CStr(pStyle.Value))
@@ -167,7 +167,7 @@ Namespace Win.OLAP
                 style.Border.Direction = BorderDirEnum.Horizontal
                 style.Border.Style = BorderStyleEnum.Flat
                 style.Border.Width = 1
-                Me.PivotStyles.Add("FixedColumnHeaderStyleLine", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleLine", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("FixedColumnHeaderStyleLine")
                 style.ParseString(CStr(pStyle.Value))
@@ -186,7 +186,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleDataActual", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleDataActual", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleDataActual")
                 style.ParseString(CStr(pStyle.Value))
@@ -201,7 +201,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleDataTrend", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleDataTrend", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleDataTrend")
                 style.ParseString(CStr(pStyle.Value))
@@ -216,7 +216,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleRankAbsolute", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankAbsolute", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankAbsolute")
                 style.ParseString(CStr(pStyle.Value))
@@ -232,7 +232,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleRankRelative", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankRelative", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankRelative")
                 style.ParseString(CStr(pStyle.Value))
@@ -248,7 +248,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleRankSkyBlue", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankSkyBlue", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankSkyBlue")
                 style.ParseString(CStr(pStyle.Value))
@@ -263,7 +263,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleRankCoral", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankCoral", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankCoral")
                 style.ParseString(CStr(pStyle.Value))
@@ -278,7 +278,7 @@ Namespace Win.OLAP
                 style.ForeColor = Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                Me.PivotStyles.Add("DataStyleRankGoldenRod", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankGoldenRod", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankGoldenRod")
                 style.ParseString(CStr(pStyle.Value))
@@ -292,7 +292,7 @@ Namespace Win.OLAP
                 style = Me.Styles.Add("DataStyleRankGraph")
                 style.MergeWith(Me.Styles("DataStyle"))
                 style.BackColor = Color.White
-                Me.PivotStyles.Add("DataStyleRankGraph", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleRankGraph", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleRankGraph")
                 style.ParseString(CStr(pStyle.Value))
@@ -304,7 +304,7 @@ Namespace Win.OLAP
                 style = Me.Styles.Add("DataStyleDataGraph")
                 style.MergeWith(Me.Styles("DataStyle"))
                 style.BackColor = Color.White
-                Me.PivotStyles.Add("DataStyleDataGraph", GetType(String), style.BuildString)
+                Me.PivotStyles.SetProperty("DataStyleDataGraph", GetType(String), style.BuildString)
             Else
                 style = Me.Styles.Add("DataStyleDataGraph")
                 style.ParseString(CStr(pStyle.Value))

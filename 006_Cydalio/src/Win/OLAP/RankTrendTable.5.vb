@@ -21,9 +21,8 @@ Partial Public MustInherit Class RankTrendTable
 
     Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
         Get
-            If Me.Data Is Nothing Then Return Nothing
-            ' DirectCast throws if Data is set but is not a Cube.
-            Return DirectCast(Data, Cydalio.Connectors.Olap.Cube)
+            If Me.RSData Is Nothing Then Return Nothing
+            Return Me.RSData.Cube
         End Get
     End Property
 
@@ -55,11 +54,11 @@ Partial Public MustInherit Class RankTrendTable
             If Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
                 Dim sp As SmartPanel = CType(Parent, SmartPanel)
                 If mvarIsBusy Then
-                    sp.SetStatusText("Panel is busy")
+                    sp.OperationText = "Panel is busy"
                 Else
                     ' Clearing uses an empty string, which also wipes any other status text the
                     ' panel was showing.
-                    sp.SetStatusText("")
+                    sp.OperationText = ""
                 End If
             End If
         End Set
@@ -72,14 +71,14 @@ Partial Public MustInherit Class RankTrendTable
             Else
                 ' Without a SmartPanel parent, the ID is computed again on every read rather than
                 ' stored, so callers should not expect the same value each time.
-                Return CStr(Utility.GetUniqueKey(False, True))
+                Return Cydalio.Common.Strings.GuidHelper.GetGUID(False, True)
             End If
         End Get
     End Property
     Public ReadOnly Property PanelName As String
         Get
             If Me.Parent IsNot Nothing AndAlso Me.Parent.GetType() Is GetType(SmartPanel) Then
-                Return CType(Me.Parent, SmartPanel).PanelName
+                Return CType(Me.Parent, SmartPanel).Name
             Else
                 Return "PowerPanels"
             End If
@@ -91,9 +90,9 @@ Partial Public MustInherit Class RankTrendTable
                 Dim sp As SmartPanel = DirectCast(Me.Parent, SmartPanel)
                 ' Only the first insight's header is used. No insights or an empty header falls
                 ' back to the default caption.
-                If sp.Insights.Count > 0 Then
-                    If Not String.IsNullOrEmpty(sp.Insights(0).HeaderText) Then
-                        Return sp.Insights(0).HeaderText
+                If sp.CPHeaders.Count > 0 Then
+                    If Not String.IsNullOrEmpty(CStr(sp.CPHeaders(0).Text)) Then
+                        Return CStr(sp.CPHeaders(0).Text)
                     End If
                 End If
             End If
@@ -108,17 +107,17 @@ Partial Public MustInherit Class RankTrendTable
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowStatistics"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
-                result = Utility.GetBoolean(prop.Value)
+                result = CBool(prop.Value)
             Else
                 result = False
             End If
             Return result
         End Get
         Set(ByVal value As Boolean)
-            ' Each setter stores the value and then refreshes the whole table; setting several
+            ' Each setter stores the value and then shows or hides the columns again; setting several
             ' switches in a row refreshes once per switch.
             Me.PivotProperties.SetProperty("ShowStatistics", GetType(Boolean), value)
-            RefreshTable()
+            ShowHideColumns()
         End Set
     End Property
     Public Property ShowRankBehaviour() As Boolean
@@ -126,7 +125,7 @@ Partial Public MustInherit Class RankTrendTable
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankBehaviour"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
-                result = Utility.GetBoolean(prop.Value)
+                result = CBool(prop.Value)
             Else
                 result = False
             End If
@@ -134,7 +133,7 @@ Partial Public MustInherit Class RankTrendTable
         End Get
         Set(ByVal value As Boolean)
             Me.PivotProperties.SetProperty("ShowRankBehaviour", GetType(Boolean), value)
-            RefreshTable()
+            ShowHideColumns()
         End Set
     End Property
     Public Property ShowRankTrend() As Boolean
@@ -142,7 +141,7 @@ Partial Public MustInherit Class RankTrendTable
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowRankTrend"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
-                result = Utility.GetBoolean(prop.Value)
+                result = CBool(prop.Value)
             Else
                 result = False
             End If
@@ -150,7 +149,7 @@ Partial Public MustInherit Class RankTrendTable
         End Get
         Set(ByVal value As Boolean)
             Me.PivotProperties.SetProperty("ShowRankTrend", GetType(Boolean), value)
-            RefreshTable()
+            ShowHideColumns()
         End Set
     End Property
     Public Property ShowDataBehaviour() As Boolean
@@ -158,7 +157,7 @@ Partial Public MustInherit Class RankTrendTable
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataBehaviour"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
-                result = Utility.GetBoolean(prop.Value)
+                result = CBool(prop.Value)
             Else
                 result = False
             End If
@@ -166,7 +165,7 @@ Partial Public MustInherit Class RankTrendTable
         End Get
         Set(ByVal value As Boolean)
             Me.PivotProperties.SetProperty("ShowDataBehaviour", GetType(Boolean), value)
-            RefreshTable()
+            ShowHideColumns()
         End Set
     End Property
     Public Property ShowDataTrend() As Boolean
@@ -174,7 +173,7 @@ Partial Public MustInherit Class RankTrendTable
             Dim prop As Cydalio.Olap.Data.PivotProperty = CType(Me.PivotProperties.Item("ShowDataTrend"), PivotProperty)
             Dim result As Boolean
             If prop IsNot Nothing AndAlso prop.Value IsNot Nothing Then
-                result = Utility.GetBoolean(prop.Value)
+                result = CBool(prop.Value)
             Else
                 result = False
             End If
@@ -182,7 +181,7 @@ Partial Public MustInherit Class RankTrendTable
         End Get
         Set(ByVal value As Boolean)
             Me.PivotProperties.SetProperty("ShowDataTrend", GetType(Boolean), value)
-            RefreshTable()
+            ShowHideColumns()
         End Set
     End Property
 

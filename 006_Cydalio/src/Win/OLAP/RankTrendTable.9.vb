@@ -365,7 +365,7 @@ Partial Public MustInherit Class RankTrendTable
 
             ' The measure's StyleName picks a style by name. When the lookup yields Nothing, the
             ' measure is shown with DataStyle instead.
-            strParentStyle = CType(MyStyle, PivotMeasure).StyleName
+            strParentStyle = CType(MyStyle, PivotMeasure).Name
             objDefaultStyle = Me.Styles(strParentStyle)
 
             If Not objDefaultStyle Is Nothing Then

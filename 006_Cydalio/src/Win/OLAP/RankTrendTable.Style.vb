@@ -183,7 +183,7 @@ Partial Public MustInherit Class RankTrendTable
             If MyCellStyle IsNot Nothing Then
                 ' When the style exists, the measure's own StyleName is returned, not the Name
                 ' used for the lookup. The two can differ.
-                Return CType(MyStyle, PivotMeasure).StyleName
+                Return CType(MyStyle, PivotMeasure).Name
             Else
                 ' A measure without a style of its own falls back to the shared data cell style
                 ' name. That name matches the DataCells entry above.
@@ -195,12 +195,12 @@ Partial Public MustInherit Class RankTrendTable
     End Function
 
     ''' <summary>
-    ''' Passes the changed style to the row sections as a string setting keyed by the style's name.
+    ''' Keeps the changed style among the table's styles as a string setting keyed by its name.
     ''' BuildString serializes the whole style into that string. MyNewStyle must not be Nothing,
     ''' because its Name is read without a check.
     ''' </summary>
     Public Sub OnPivotTableStyleChanged(ByVal MyNewStyle As CellStyle) Implements IPivotTableStyle.OnPivotTableStyleChanged
-        RowSections.UpdatePivotStyle(MyNewStyle.Name, GetType(String), MyNewStyle.BuildString())
+        Me.PivotStyles.SetProperty(MyNewStyle.Name, GetType(String), MyNewStyle.BuildString())
     End Sub
 End Class
 End Namespace

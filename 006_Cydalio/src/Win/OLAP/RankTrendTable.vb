@@ -135,7 +135,7 @@ Namespace Win.OLAP
             Get
                 ' Every report built on this grid reports the same query type, whatever the
                 ' subclass runs.
-                Return QueryTypeEnum.OverruleAnalysis
+                Return QueryTypeEnum.RankStabilityQuery
             End Get
         End Property
 
@@ -320,7 +320,7 @@ Namespace Win.OLAP
 
                 mySmartPanel = CType(Me.Parent, SmartPanel)
 
-                mySmartPanel.Activate()
+                mySmartPanel.Focus()
 
             End If
 
@@ -397,18 +397,16 @@ Namespace Win.OLAP
             myReportSheet = New ReportSheetType("Sheet 1", MySolution)
 
             myGroup = New ReportGroupType("Group 1")
-            ' With fixed and minimum width both 180, the group starts at 180 and cannot shrink
-            ' below it.
-            myGroup.DefaultFixedWidth = 180
-            myGroup.DefaultMinimumWidth = 180
+            ' The group starts 180 wide.
+            myGroup.Size = 180
 
-            ' The panel records this control's runtime type and instance, so a subclass lays
+            ' The panel records this control's query type and instance, so a subclass lays
             ' itself out rather than the base class.
-            myPanel = New ReportPanelType(Me.GetType, Me, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Close)
+            myPanel = New ReportPanelType(Me.QueryType, Me, "PowerPanel 1", Me.QueryUsageMode)
 
-            myGroup.Panels.Add(myPanel)
+            myGroup.ReportPanelTypes.Add(myPanel)
 
-            myReportSheet.Groups.Add(myGroup)
+            myReportSheet.ReportGroupTypes.Add(myGroup)
 
             mySheets = New ReportSheetTypes
             mySheets.Add(myReportSheet)
