@@ -26,81 +26,6 @@ Partial Public Class DockStartPage
 
 #Region "Save & Load"
 
-    ''' <summary>
-    ''' Writes the levels and nodes as tagged text into the current panel's body. With no levels the
-    ''' text stays empty, and the body is not changed.
-    ''' </summary>
-    Friend Sub Save()
-        Dim mvarPath As String
-        Dim builder As New StringBuilder(String.Empty)
-        Dim preNode As StartPageNode
-
-        If Me.StartPage.Levels.Count > 0 Then
-
-            builder.Append("<Body>")
-
-            ' Type
-            builder.Append(Replace("<Type><![CDATA[XXX]]></Type>", "XXX", Me.StartPage.PanelType))
-
-            ' Body is closed before StartPageLevels, so the text has two sibling elements and no
-            ' single enclosing root.
-            builder.Append("</Body>")
-
-            builder.Append("<StartPageLevels>")
-
-            For Each prelevel As StartPageLevel In Me.StartPage.Levels
-
-                builder.Append("<StartPageLevel>")
-                ' Type
-                builder.Append(Replace("<Type><![CDATA[XXX]]></Type>", "XXX", prelevel.Type.ToString()))
-
-                ' The StartPageNodes wrapper is always written, so a level with no nodes still
-                ' gets an empty element.
-                builder.Append("<StartPageNodes>")
-                If prelevel.Nodes.Count > 0 Then
-                    For Each preNode In prelevel.Nodes
-
-                        builder.Append("<StartPageNode>")
-
-                        ' Type
-                        builder.Append(Replace("<Type><![CDATA[XXX]]></Type>", "XXX", preNode.Type.ToString()))
-                        ' Caption
-                        builder.Append(Replace("<Caption><![CDATA[XXX]]></Caption>", "XXX", preNode.Caption))
-                        ' Style
-                        builder.Append(Replace("<Style><![CDATA[XXX]]></Style>", "XXX", preNode.Style))
-
-                        ' Tag
-                        If preNode.Tag IsNot Nothing Then
-                            ' This is an exact type match, so a subclass of SolutionFile is not
-                            ' saved. Only its FileName is stored.
-                            If preNode.Tag.GetType() Is GetType(SolutionFile) Then
-                                builder.Append("<Tag>")
-                                builder.Append(Replace("<SolutionFile><![CDATA[XXX]]></SolutionFile>", "XXX", CType(preNode.Tag, SolutionFile).FileName))
-                                builder.Append("</Tag>")
-                            End If
-                        End If
-
-                        builder.Append("</StartPageNode>")
-                    Next
-                End If
-
-                builder.Append("</StartPageNodes>")
-                builder.Append("</StartPageLevel>")
-
-            Next prelevel
-
-            builder.Append("</StartPageLevels>")
-
-        End If
-
-        mvarPath = builder.ToString()
-
-        ' Empty text means there were no levels, so the previous body is kept rather than cleared.
-        If Not String.IsNullOrEmpty(mvarPath) Then
-            Me.CIVB.CurrentPanel.PanelBody = mvarPath
-        End If
-
-    End Sub
 
 #End Region
 
@@ -110,11 +35,11 @@ Partial Public Class DockStartPage
     ''' </summary>
     Private Sub PreparePoupMenu()
 
-        If Me.MenuNodeDynamic Is Nothing Then
+        If Me.PopupMenu Is Nothing Then
 
-            Me.MenuNodeDynamic = New ContextMenuStrip
+            Me.PopupMenu = New ContextMenuStrip
 
-            Me.MenuNodeDynamic.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
+            Me.PopupMenu.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
 
         End If
 
@@ -144,11 +69,11 @@ Partial Public Class DockStartPage
 
             mvarObject = CType(mvarSelectedNode.Tag, SolutionFile)
 
-            If Not mvarObject.Exists Then Exit Sub
+            If Not mvarObject.CanOpen Then Exit Sub
 
             ' An already open solution file is not opened a second time.
-            If Not Me.CIVB.IsSolutionFileOpened(CType(mvarSelectedNode.Tag, SolutionFile)) Then
-                CIVB.ExecuteSolutionFile(CType(mvarSelectedNode.Tag, SolutionFile))
+            If Not Me.Caller.IsSolutionFileOpened(CType(mvarSelectedNode.Tag, SolutionFile)) Then
+                Me.Caller.SolutionSource.Execute(CType(mvarSelectedNode.Tag, SolutionFile))
             End If
 
         End If

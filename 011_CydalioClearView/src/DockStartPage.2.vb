@@ -39,9 +39,7 @@ Partial Public Class DockStartPage
         ' InitializeComponent must run first, since the setter paints TabMain and
         ' StartPageExplorer. mvarCaller must be set first, since this line reads Me.Caller.
         Me.ColorSchema = Me.Caller.ColorSchema
-        LoadLogo(TabMain, Me.Caller)
-        Me.StartPageExplorer.Caller = MyCaller
-        Me.SetupToolTip()
+        Me.StartPageExplorer.Owner = Me
 
     End Sub
 

@@ -11,73 +11,6 @@ Partial Public Class DockStartPage
 
 #Region " Methods "
 
-    Private Sub OnMenuDelete(ByVal sender As Object, ByVal e As System.EventArgs)
-
-        Dim mBln As Boolean
-
-        mBln = mvarSelectedNode Is Nothing
-        If mBln = True Then Exit Sub
-
-        mBln = mvarSelectedNode.Tag Is Nothing
-        If mBln = True Then Exit Sub
-
-        mBln = Not mvarSelectedNode.CanBeDeleted
-        If mBln = True Then Exit Sub
-
-        Select Case mvarSelectedNode.NodeType
-            Case SPNodeTypeEnum.ReportGroup
-                mBln = mvarSelectedNode.Tag IsNot Nothing
-                If mBln = True Then
-                    ' A group node's Tag is the level itself, so the whole level and its
-                    ' reports leave the explorer.
-                    StartPageExplorer.StartPageLevels.Remove(CType(mvarSelectedNode.Tag, StartPageLevel))
-                    SaveStartPage()
-                    RefreshStartPage()
-                End If
-            Case SPNodeTypeEnum.Report
-                mBln = mvarSelectedNode IsNot Nothing
-                If mBln = True Then
-                    ' A report node's Tag is taken as its owning level, so the node is removed
-                    ' from that level's list.
-                    CType(mvarSelectedNode.Tag, StartPageLevel).StartPageNodes.Remove(mvarSelectedNode)
-                    SaveStartPage()
-                    RefreshStartPage()
-                End If
-        End Select
-
-    End Sub
-
-    Private Sub OnMenuRename(ByVal sender As Object, ByVal e As System.EventArgs)
-
-        Dim mValue As String
-        Dim mBln As Boolean
-
-        mBln = mvarSelectedNode Is Nothing
-        If mBln = True Then Exit Sub
-
-        mBln = mvarSelectedNode.Tag Is Nothing
-        If mBln = True Then Exit Sub
-
-        mValue = String.Empty
-
-        Using mDialog As New DialogRename(StartPageExplorer.ParentWindow, mvarSelectedNode.Text, Nothing)
-            mDialog.ShowDialog(Me)
-            mBln = mDialog.DialogOk
-            If mBln = True Then
-                mValue = CStr(mDialog.NewName)
-            End If
-        End Using
-
-        ' A cancelled dialog and an empty name both leave mValue empty, so a name can never be
-        ' cleared; CStr turns a Nothing value into an empty string too.
-        mBln = (mValue = String.Empty)
-        If mBln = True Then Exit Sub
-
-        SetNodeText(mvarSelectedNode, mValue)
-        SaveStartPage()
-        RefreshStartPage()
-
-    End Sub
 
     Friend Function GetStartupObjects() As List(Of SolutionFile)
 
@@ -104,27 +37,6 @@ Partial Public Class DockStartPage
 
     End Function
 
-    Private Function SetLocalization(ByVal MyString As String) As String
-
-        Dim mBln As Boolean
-        Dim mValue As String
-
-        ' Nothing and empty input both give String.Empty.
-        mBln = String.IsNullOrEmpty(MyString)
-        If mBln = True Then
-            mValue = String.Empty
-        Else
-            ' @Solution is replaced before @Location, so a title holding "@Location" gets the
-            ' location as well. Example: "Open @Solution" with title "Sales" gives "Open
-            ' Sales".
-            MyString = Replace(MyString, "@Solution", Solution.Title)
-            MyString = Replace(MyString, "@Location", Solution.Location)
-            mValue = MyString
-        End If
-
-        Return mValue
-
-    End Function
 
 #End Region
 
@@ -132,9 +44,8 @@ Partial Public Class DockStartPage
 
     Public Property ShowToolTips As Boolean Implements Cydalio.Common.ISuperToolTip.ShowToolTips
         Get
-            ' The value lives in the hosting window; the setter stores nothing, and Parent
-            ' must implement IToolTip or the cast throws.
-            Return CType(Me.Parent, PowerPanels.Repositories.IToolTip).ShowToolTips
+            ' The value lives in the main window that created the page; the setter stores nothing.
+            Return Me.Caller.ShowToolTips
         End Get
         Set(value As Boolean)
 
@@ -143,7 +54,7 @@ Partial Public Class DockStartPage
 
     Public ReadOnly Property C1SuperTooltip As C1.Win.C1SuperTooltip.C1SuperTooltip Implements Cydalio.Common.ISuperToolTip.C1SuperTooltip
         Get
-            Return CType(Me.Parent, PowerPanels.Repositories.IToolTip).C1SuperTooltip
+            Return Me.Caller.C1SuperTooltip
         End Get
     End Property
 
@@ -153,8 +64,8 @@ Partial Public Class DockStartPage
 
     Public ReadOnly Property License As Common.Constants.LicenseEnum Implements Common.ILicense.License
         Get
-            ' Parent must implement the repositories ILicense, or the cast throws.
-            Return CType(Me.Parent, PowerPanels.Repositories.ILicense).License
+            ' The licence level is the main window's.
+            Return Me.Caller.License
         End Get
     End Property
 

@@ -84,7 +84,6 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
                 ' the choice to the OLAP provider.
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
-                    ConnectionDialog.ShowProviderList(Me.Project)
                     ' The dialog is modal. The source is read only when the user accepted and
                     ' picked one, so cancelling leaves DataSource as Nothing.
                     ConnectionDialog.ShowDialog(Me)
@@ -151,7 +150,6 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
-                    ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)
 
                     BooleanValue = ConnectionDialog.DialogOk AndAlso Not ConnectionDialog.DataSource Is Nothing
@@ -212,7 +210,6 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
                 ConnectionDialog = New DialogSelectDataSource(DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
                 Try
-                    ConnectionDialog.ShowProviderList(Me.Project)
                     ConnectionDialog.ShowDialog(Me)
 
                     BooleanValue = ConnectionDialog.DialogOk AndAlso Not ConnectionDialog.DataSource Is Nothing

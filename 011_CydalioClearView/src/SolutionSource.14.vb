@@ -71,7 +71,7 @@ Partial Public Class SolutionSource
         If TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.DataSource)) Then
 
             ' The flag is set before BeginEdit, so it already holds when label editing starts.
-            AllowRename = True
+            Me.LabelEdit = True
             ' BeginEdit is skipped when the node is already in edit mode, so a repeated menu click
             ' does not restart editing.
             If Not Me.SelectedNode.IsEditing Then
@@ -80,14 +80,14 @@ Partial Public Class SolutionSource
 
         ElseIf TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.SolutionFolder)) Then
 
-            AllowRename = True
+            Me.LabelEdit = True
             If Not Me.SelectedNode.IsEditing Then
                 Me.SelectedNode.BeginEdit()
             End If
 
         ElseIf TypeComparison = (ToolStripMenuItem.Tag.GetType Is GetType(Cydalio.Solutions.SolutionFile)) Then
 
-            AllowRename = True
+            Me.LabelEdit = True
             If Not Me.SelectedNode.IsEditing Then
                 Me.SelectedNode.BeginEdit()
             End If
@@ -95,7 +95,7 @@ Partial Public Class SolutionSource
         Else
 
             ' Any other tag type clears the flag and starts no edit.
-            AllowRename = False
+            Me.LabelEdit = False
 
         End If
 

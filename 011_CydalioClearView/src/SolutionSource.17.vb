@@ -67,7 +67,6 @@ Partial Public Class SolutionSource
             MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
-                MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
                 MyDialogSelectAllDataSource.ShowDialog(Me)
                 If MyDialogSelectAllDataSource.DialogOk AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectAllDataSource.DataSource
@@ -88,7 +87,6 @@ Partial Public Class SolutionSource
             MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
-                MyDialogSelectSolution.InitPanels(Me.DataSourceClient)
                 MyDialogSelectSolution.ShowDialog(Me)
                 If MyDialogSelectSolution.DialogOk AndAlso Not MyDialogSelectSolution.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectSolution.DataSource
@@ -276,7 +274,6 @@ Partial Public Class SolutionSource
             MyDialogSelectAllDataSource = New DialogSelectAllDataSource(Me.SolutionClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
-                MyDialogSelectAllDataSource.InitPanels(Me.DataSourceClient)
                 MyDialogSelectAllDataSource.ShowDialog(Me)
                 If MyDialogSelectAllDataSource.DialogOk AndAlso Not MyDialogSelectAllDataSource.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectAllDataSource.DataSource
@@ -295,7 +292,6 @@ Partial Public Class SolutionSource
             MyDialogSelectSolution = New DialogSelectDataSource(MySolution.DataSourceClient, Me.ImageList, "MSOLAP", Me.ColorSchema, Me)
 
             Try
-                MyDialogSelectSolution.InitPanels(Me.DataSourceClient)
                 MyDialogSelectSolution.ShowDialog(Me)
                 If MyDialogSelectSolution.DialogOk AndAlso Not MyDialogSelectSolution.DataSource Is Nothing Then
                     MyDataSource = MyDialogSelectSolution.DataSource

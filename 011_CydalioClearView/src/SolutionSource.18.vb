@@ -86,7 +86,6 @@ Partial Public Class SolutionSource
         ' one, it lists only that solution's sources.
         If SolutionClient.Solutions.Count > 1 Then
             Using MyDialog As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
-                MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
                     MyDataSource = CType(MyDialog.DataSource, DataSource)
@@ -101,7 +100,6 @@ Partial Public Class SolutionSource
                 Return
             End If
             Using MyDialog As New DialogSelectDataSource(MySolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", Me.ColorSchema, Me)
-                MyDialog.Execute(Me.ApplicationUI)
                 MyDialog.ShowDialog(Me)
                 If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
                     MyDataSource = CType(MyDialog.DataSource, DataSource)

@@ -60,9 +60,8 @@ Partial Public Class SolutionSource
         Dim selectedSource As DataSource = Nothing
 
         Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
-        ' The Finally closes the dialog even if Open or ShowDialog throws.
+        ' The Finally closes the dialog even if ShowDialog throws.
         Try
-            selectDataSource.Open(PeldaRio)
             selectDataSource.ShowDialog(Me)
 
             If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then
@@ -206,7 +205,6 @@ Partial Public Class SolutionSource
 
                 Dim selectDataSource As New DialogSelectAllDataSource(SolutionClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
                 Try
-                    selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
 
                     If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then
@@ -231,7 +229,6 @@ Partial Public Class SolutionSource
 
                 Dim selectDataSource As New DialogSelectDataSource(rootSolution.DataSourceClient, Me.Caller.ImageList16, "MSOLAP", ColorSchema, Me)
                 Try
-                    selectDataSource.Open(PeldaRio)
                     selectDataSource.ShowDialog(Me)
 
                     If selectDataSource.DialogOk AndAlso selectDataSource.DataSource IsNot Nothing Then

@@ -184,7 +184,7 @@ Public Class StartPageExplorer
 
         ' objNode is the hit node here, because the loops exit as soon as objTarget is set.
         Select Case objNode.Type
-            Case SPNodeTypeEnum.Solution, SPNodeTypeEnum.Shortcut
+            Case SPNodeTypeEnum.Solution, SPNodeTypeEnum.Report
                 ' mvarFormatString is empty unless the last DragOver saw exactly one data format.
                 If Not String.IsNullOrEmpty(mvarFormatString) AndAlso Me.Owner IsNot Nothing Then
                     Me.Owner.InvokeNodePropertyChanged(objNode, StartPage.PropertyEnum.Value, e.Data.GetData(mvarFormatString))
@@ -194,7 +194,7 @@ Public Class StartPageExplorer
         Try
             ' Reapplies the scroll position captured before the owner handled the drop, and any
             ' failure is ignored.
-            Me.CustomScrollPosition = New Point(ptScroll.X, ptScroll.Y)
+            Me.AutoScrollPosition = New Point(-ptScroll.X, -ptScroll.Y)
         Catch ex As Exception
         End Try
 
@@ -284,12 +284,12 @@ Public Class StartPageExplorer
         End If
 
         Select Case objNode.Type
-            Case SPNodeTypeEnum.Header
-                ' Header nodes never accept a drop.
+            Case SPNodeTypeEnum.ReportGroup
+                ' Group nodes never accept a drop.
                 e.Effect = DragDropEffects.None
                 Return
 
-            Case SPNodeTypeEnum.Solution, SPNodeTypeEnum.Shortcut
+            Case SPNodeTypeEnum.Solution, SPNodeTypeEnum.Report
                 arrFormats = e.Data.GetFormats()
                 strFormat = ""
                 ' Cleared first, so a stale format from an earlier drag cannot reach DragDrop.
