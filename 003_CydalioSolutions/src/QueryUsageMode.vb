@@ -16,4 +16,5 @@ Public Enum QueryUsageMode
     SnapshotAnalysis = SnapShot
     DAXTable = DAX
     Raw = Pivot
+    None = 7
 End Enum
