@@ -103,6 +103,13 @@ Namespace Connectors.Olap
             End Set
         End Property
 
+        ''' <summary>
+        ''' The object as lists and captions show it (the connection dialog's database and cube options): its name.
+        ''' </summary>
+        Public Overrides Function ToString() As String
+            Return Name
+        End Function
+
         Public Overridable Property OlapProperties() As OlapProperties Implements IBaseObject.OlapProperties
             Get
                 ' Recreated when empty, so the getter never returns Nothing, even after the setter

@@ -1,0 +1,42 @@
+Imports C1.Win.C1InputPanel
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The cube connection dialog under Xvfb: connecting to the server its input panel names lists the
+''' server's databases and the first database's cubes by name; a cube picked there names the data
+''' source, and OK (on the ribbon status bar) is enabled once the database and cube are given.
+''' </summary>
+Public Class CubeConnectionDialogTests
+
+    <Fact>
+    Public Sub ConnectingListsTheDatabasesAndCubesAndAPickedCubeNamesTheDataSource()
+        Dim MyDirectory As String = IO.Path.Combine(IO.Path.GetTempPath(), "CubeConnectionDialogTests" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(MyDirectory)
+        Try
+            Dim MyClient As DataSourceClient = New Solution(New SolutionClient(), MyDirectory).DataSourceClient
+            Using MyDialog As New Cydalio.Win.Connection.DialogCubeConnection(MyClient, New ImageList(), ColorSchemaEnum.Blue)
+                MyDialog.Show()
+                Dim MyPanel As C1InputPanel = MyDialog.Controls.OfType(Of C1InputPanel)().Single()
+                Dim MyItem = Function(MyName As String) MyPanel.Items.Single(Function(i) i.Name = MyName)
+                Dim MyOK = MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK")
+
+                MyItem("CboServers").Text = "SampleCube.xml"
+                CType(MyItem("ButtonConnect"), InputButton).PerformClick()
+                Assert.Equal({"Sales Sample"}, CType(MyItem("cboDatabases"), InputComboBox).Items.Select(Function(o) o.Text))
+                Dim MyCubes As InputComboBox = CType(MyItem("cboCubes"), InputComboBox)
+                MyCubes.SelectedIndex = MyCubes.Items.IndexOf(MyCubes.Items.OfType(Of InputOption)().Single(Function(o) o.Text = "Sales"))
+
+                Assert.Equal("Sales(Sales Sample.SampleCube.xml)", MyItem("txtDSName").Text)
+                Assert.False(MyOK.Enabled)
+                MyItem("txtDatabaseName").Text = "Sales Sample"
+                MyItem("txtCubeName").Text = "Sales"
+                Assert.True(MyOK.Enabled)
+            End Using
+        Finally
+            IO.Directory.Delete(MyDirectory, True)
+        End Try
+    End Sub
+
+End Class
