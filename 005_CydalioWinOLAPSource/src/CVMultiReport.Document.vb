@@ -38,4 +38,16 @@ Partial Public MustInherit Class CVMultiReport
     Public MustOverride Function GetNativeMailFile() As String
     Public MustOverride Sub ClearPanelWithThisReportServer(ByVal MyServer As Cydalio.ReportingServices.ObjectModel.ReportServer)
     Public MustOverride Function IsDocumentWithThisDataSourceOpened(ByVal MyCheckDataSource As Cydalio.Solutions.DataSource) As Boolean
+
+    ''' <summary>
+    ''' What the document shows now: the control (pivot table, SQL table, graph...) in the current
+    ''' panel of its current sheet, or Nothing while that panel is empty.
+    ''' </summary>
+    Public ReadOnly Property Content() As Object Implements IBaseDocument.Content
+        Get
+            If Me.CurrentSheet Is Nothing OrElse Me.CurrentSheet.CurrentPanel Is Nothing Then Return Nothing
+            If Me.CurrentSheet.CurrentPanel.Controls.Count = 0 Then Return Nothing
+            Return Me.CurrentSheet.CurrentPanel.Controls(0)
+        End Get
+    End Property
 End Class

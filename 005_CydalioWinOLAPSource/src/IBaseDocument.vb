@@ -23,6 +23,7 @@ Public Interface IBaseDocument
     Sub AddReportFilters(ByVal MyParserObjects As Cydalio.OlapParser.ParserObjects, Optional ByVal MyReplace As Boolean = False)
     Property Comments() As String
     ReadOnly Property CurrentSheet() As CVReportSheet
+    ReadOnly Property Content() As Object
     Property AllowCascading As Boolean
     Sub DuplicateSheet()
     Sub NewWindow()
