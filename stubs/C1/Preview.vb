@@ -220,6 +220,40 @@ Namespace C1.C1Preview
 
     Public Class RenderArea
         Inherits RenderObject
+        ''' <summary>The unit of the area's measures.</summary>
+        Public Property UnitType As UnitTypeEnum
+        Public ReadOnly Property Pictures As RenderPictures
+        Public Sub New()
+            Pictures = New RenderPictures(Me)
+        End Sub
+        ''' <summary>Removes the area's content.</summary>
+        Public Sub Clear()
+            Children.Clear()
+        End Sub
+        ''' <summary>
+        ''' Writes the page fields of the area's texts (&amp;p the page's number, &amp;P the page count) for a page; with
+        ''' Nothing they stay fields, which each page fills in as it is drawn.
+        ''' </summary>
+        Public Sub ProcessPageFields(page As C1Page)
+            If page Is Nothing Then Return
+            Dim count = If(Document Is Nothing, 0, Document.Pages.Count)
+            For Each t In Children.OfType(Of RenderText)()
+                t.Text = RenderText.FillPageFields(t.Text, page.Index + 1, count)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>The pictures of an area: each one added is an image object at the end of the area.</summary>
+    Public Class RenderPictures
+        Private ReadOnly mArea As RenderArea
+        Friend Sub New(area As RenderArea)
+            mArea = area
+        End Sub
+        Public Function Add(image As Image, width As Unit, height As Unit, align As ImageAlign) As RenderImage
+            Dim picture As New RenderImage(image, align) With {.Width = width, .Height = height}
+            mArea.Children.Add(picture)
+            Return picture
+        End Function
     End Class
 
     Public Class RenderFragment
@@ -254,11 +288,17 @@ Namespace C1.C1Preview
             Dim h = g.MeasureString(Text, Style.Font, CInt(Math.Max(1, width))).Height
             Return {New Slice With {.Height = h, .Owner = Me, .Draw = AddressOf Paint}}
         End Function
+        ''' <summary>The number and count of the page being drawn, for the page fields of the texts on it.</summary>
+        <ThreadStatic> Friend Shared DrawnPageNo, DrawnPageCount As Integer
+        Friend Shared Function FillPageFields(text As String, pageNo As Integer, pageCount As Integer) As String
+            If pageNo <= 0 Then Return text
+            Return text.Replace("&p", pageNo.ToString()).Replace("&P", pageCount.ToString())
+        End Function
         Private Sub Paint(g As Graphics, r As RectangleF)
             Using sf As New StringFormat()
                 sf.Alignment = If(Style.TextAlignHorz = AlignHorzEnum.Center, StringAlignment.Center, If(Style.TextAlignHorz = AlignHorzEnum.Right OrElse Style.TextAlignHorz = AlignHorzEnum.Far, StringAlignment.Far, StringAlignment.Near))
                 Using b As New SolidBrush(Style.TextColor)
-                    g.DrawString(Text, Style.Font, b, r, sf)
+                    g.DrawString(FillPageFields(Text, DrawnPageNo, DrawnPageCount), Style.Font, b, r, sf)
                 End Using
             End Using
         End Sub
@@ -587,6 +627,8 @@ Namespace C1.C1Preview
 
         ''' <summary>Draws a page: header at the top margin, the page's slices, footer at the bottom margin.</summary>
         Private Sub DrawPage(g As Graphics, index As Integer)
+            RenderText.DrawnPageNo = index + 1
+            RenderText.DrawnPageCount = mPageSlices.Count
             Dim layout = LayoutFor(index)
             Dim area = PageArea(layout)
             Dim y = area.Top
@@ -605,6 +647,7 @@ Namespace C1.C1Preview
                 Dim h = layout.PageFooter.Measure(g, area.Width)
                 layout.PageFooter.DrawAll(g, New RectangleF(area.Left, area.Bottom - h, area.Width, h))
             End If
+            RenderText.DrawnPageNo = 0
         End Sub
 
         ''' <summary>The pages as pictures at 96 dpi, drawn without a printer (the preview shows these).</summary>
