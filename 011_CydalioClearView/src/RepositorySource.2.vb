@@ -40,46 +40,39 @@ Partial Public Class RepositorySource
         PopupMenu = New ContextMenuStrip
         PopupMenu.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
 
-        Me.MenuItem1 = New ToolStripMenuItem
-        Me.mnuNew = New ToolStripMenuItem
-        Me.mnuSettings = New ToolStripMenuItem
+        Me.MenuDelete = New ToolStripMenuItem
+        Me.MenuRegister = New ToolStripMenuItem
+        Me.MenuRepositorySettings = New ToolStripMenuItem
 
-        PopupMenu.Items.Add(Me.MenuItem1)
-        PopupMenu.Items.Add(Me.mnuNew)
-        PopupMenu.Items.Add(Me.mnuSettings)
+        PopupMenu.Items.Add(Me.MenuDelete)
+        PopupMenu.Items.Add(Me.MenuRegister)
+        PopupMenu.Items.Add(Me.MenuRepositorySettings)
 
-        Me.mnuRename = New ToolStripMenuItem
-        Me.MenuItem5 = New ToolStripMenuItem
+        Me.MenuRefresh = New ToolStripMenuItem
+        Me.MenuShareWith = New ToolStripMenuItem
 
-        Me.mnuShare = New ToolStripMenuItem
-        Me.mnuDisconnect = New ToolStripMenuItem
-        Me.mnuConnect = New ToolStripMenuItem
-        Me.mnuExecute = New ToolStripMenuItem
+        Me.MenuDisconnect = New ToolStripMenuItem
+        Me.MenuConnect = New ToolStripMenuItem
+        Me.MenuExecute = New ToolStripMenuItem
 
-        Me.mnuNewReportGroup = New ToolStripMenuItem
-        Me.mnuRenameReportGroup = New ToolStripMenuItem
+        Me.MenuNewReportGroup = New ToolStripMenuItem
+        Me.MenuRename = New ToolStripMenuItem
 
-        Me.mnuUnRegister = New ToolStripMenuItem
-        Me.MenuItem2 = New ToolStripMenuItem
+        Me.MenuUnregister = New ToolStripMenuItem
 
-        Me.MenuItem8 = New ToolStripMenuItem
-        Me.MenuItem9 = New ToolStripMenuItem
-        Me.mnuDelete = New ToolStripMenuItem
-        Me.mnuCopy = New ToolStripMenuItem
-        Me.MenuItem12 = New ToolStripMenuItem
 
-        Me.mnuNew.Text = "Register New PowerPanels Repository..."
-        Me.mnuUnRegister.Text = "UnRegister PowerPanels Repository"
-        Me.mnuConnect.Text = "Connect"
-        Me.mnuDisconnect.Text = "Disconnect"
-        Me.mnuNewReportGroup.Text = "New report group..."
-        Me.mnuRename.Text = "Refresh"
-        Me.mnuExecute.Text = "Execute"
-        Me.mnuRenameReportGroup.Text = "Rename"
-        Me.MenuItem1.Text = "Delete"
-        Me.MenuItem1.Image = Caller.ImageList16.Images(7)
-        Me.mnuSettings.Text = "Settings..."
-        Me.MenuItem5.Text = "Share with..."
+        Me.MenuRegister.Text = "Register New PowerPanels Repository..."
+        Me.MenuUnregister.Text = "UnRegister PowerPanels Repository"
+        Me.MenuConnect.Text = "Connect"
+        Me.MenuDisconnect.Text = "Disconnect"
+        Me.MenuNewReportGroup.Text = "New report group..."
+        Me.MenuRefresh.Text = "Refresh"
+        Me.MenuExecute.Text = "Execute"
+        Me.MenuRename.Text = "Rename"
+        Me.MenuDelete.Text = "Delete"
+        Me.MenuDelete.Image = Caller.ImageList16.Images(7)
+        Me.MenuRepositorySettings.Text = "Settings..."
+        Me.MenuShareWith.Text = "Share with..."
 
         ' With no registered repositories the menu is still built and the tree stays empty.
         Dim hasRepositories As Boolean = Caller.SolutionClient.PowerPanelsRepositories.Count > 0

@@ -18,17 +18,15 @@ Partial Public Class RepositorySource
     ''' clicked node carries over.
     ''' </summary>
     Private Sub PrepareContextMenu(ByVal MyDataObject As Object)
-        mnuOpenRepository.Enabled = False
-        mnuCloseRepository.Enabled = False
-        mnuConnect.Enabled = False
-        mnuDisconnect.Enabled = False
-        mnuCreateReportGroup.Enabled = False
-        mnuCreateReport.Enabled = False
-        mnuOpenReport.Enabled = False
-        mnuDelete.Enabled = False
-        mnuMove.Enabled = False
-        mnuRepositoryProperties.Enabled = False
-        mnuRename.Enabled = False
+        MenuRegister.Enabled = False
+        MenuUnregister.Enabled = False
+        MenuConnect.Enabled = False
+        MenuDisconnect.Enabled = False
+        MenuNewReportGroup.Enabled = False
+        MenuExecute.Enabled = False
+        MenuDelete.Enabled = False
+        MenuRepositorySettings.Enabled = False
+        MenuRename.Enabled = False
         PopupMenu.Items.Clear()
 
         Dim IsNothingDO As Boolean = (MyDataObject Is Nothing)
@@ -40,54 +38,44 @@ Partial Public Class RepositorySource
         ' other type adds no items and the menu stays empty.
         Select Case True
             Case (Me.SelectedNode.Tag.GetType() Is GetType(PowerPanelsRepositories))
-                mnuOpenRepository.Enabled = True
-                PopupMenu.Items.Add(mnuOpenRepository)
+                MenuRegister.Enabled = True
+                PopupMenu.Items.Add(MenuRegister)
             Case (Me.SelectedNode.Tag.GetType() Is GetType(PowerPanelsRepository))
-                mnuCloseRepository.Enabled = True
-                mnuConnect.Enabled = Not CType(Me.SelectedNode.Tag, PowerPanelsRepository).IsConnected
-                mnuDisconnect.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).IsConnected
-                mnuCreateReportGroup.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).IsConnected
-                mnuCreateReport.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).IsConnected
-                mnuRepositoryProperties.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).IsConnected
-                PopupMenu.Items.Add(mnuCloseRepository)
+                MenuUnregister.Enabled = True
+                MenuConnect.Enabled = Not CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
+                MenuDisconnect.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
+                MenuNewReportGroup.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
+                MenuRepositorySettings.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
+                PopupMenu.Items.Add(MenuUnregister)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuConnect)
-                PopupMenu.Items.Add(mnuDisconnect)
+                PopupMenu.Items.Add(MenuConnect)
+                PopupMenu.Items.Add(MenuDisconnect)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuCreateReportGroup)
+                PopupMenu.Items.Add(MenuNewReportGroup)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuCreateReport)
-                PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuRepositoryProperties)
+                PopupMenu.Items.Add(MenuRepositorySettings)
             Case (Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup))
-                mnuCreateReportGroup.Enabled = CType(Me.SelectedNode.Tag, ReportGroup).Repository.IsConnected
-                mnuCreateReport.Enabled = CType(Me.SelectedNode.Tag, ReportGroup).Repository.IsConnected
-                ' Delete, move and rename on a group need both a connection and administrator
+                MenuNewReportGroup.Enabled = CType(Me.SelectedNode.Tag, ReportGroup).Repository.Authenticated
+                ' Delete and rename on a group need both a connection and administrator
                 ' rights.
-                mnuDelete.Enabled = mnuCreateReport.Enabled AndAlso CType(Me.SelectedNode.Tag, ReportGroup).Repository.IsAdministrator
-                mnuMove.Enabled = mnuDelete.Enabled
-                mnuRename.Enabled = mnuDelete.Enabled
-                PopupMenu.Items.Add(mnuCreateReportGroup)
+                MenuDelete.Enabled = MenuNewReportGroup.Enabled AndAlso CType(Me.SelectedNode.Tag, ReportGroup).Repository.IsAdmin
+                MenuRename.Enabled = MenuDelete.Enabled
+                PopupMenu.Items.Add(MenuNewReportGroup)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuRename)
+                PopupMenu.Items.Add(MenuRename)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuCreateReport)
-                PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuDelete)
-                PopupMenu.Items.Add(mnuMove)
+                PopupMenu.Items.Add(MenuDelete)
             Case (Me.SelectedNode.Tag.GetType() Is GetType(Report))
-                mnuDelete.Enabled = CType(Me.SelectedNode.Tag, Report).Repository.IsAdministrator
-                mnuMove.Enabled = mnuDelete.Enabled
-                ' Only opening a report depends on the connection; rename, move and delete
+                MenuDelete.Enabled = CType(Me.SelectedNode.Tag, Report).Repository.IsAdmin
+                ' Only opening a report depends on the connection; rename and delete
                 ' follow the administrator flag.
-                mnuOpenReport.Enabled = CType(Me.SelectedNode.Tag, Report).Repository.IsConnected
-                mnuRename.Enabled = mnuDelete.Enabled
-                PopupMenu.Items.Add(mnuOpenReport)
+                MenuExecute.Enabled = CType(Me.SelectedNode.Tag, Report).Repository.Authenticated
+                MenuRename.Enabled = MenuDelete.Enabled
+                PopupMenu.Items.Add(MenuExecute)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuRename)
+                PopupMenu.Items.Add(MenuRename)
                 PopupMenu.Items.Add(New ToolStripSeparator)
-                PopupMenu.Items.Add(mnuDelete)
-                PopupMenu.Items.Add(mnuMove)
+                PopupMenu.Items.Add(MenuDelete)
         End Select
     End Sub
 #End Region
@@ -95,7 +83,7 @@ Partial Public Class RepositorySource
 
 #Region "Events"
 
-    Private Sub Me_AfterExpand(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub Me_AfterExpand(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles Me.AfterExpand
         Dim IsNothingObjectSelected As Boolean = (e.Node Is Nothing)
         If IsNothingObjectSelected Then
             Exit Sub
@@ -112,7 +100,7 @@ Partial Public Class RepositorySource
         e.Node.Collapse()
     End Sub
 
-    Private Sub Me_BeforeExpand(ByVal MySender As Object, ByVal e As TreeViewCancelEventArgs)
+    Private Sub Me_BeforeExpand(ByVal MySender As Object, ByVal e As TreeViewCancelEventArgs) Handles Me.BeforeExpand
         Dim IsNothingObjectSelected As Boolean = (e.Node Is Nothing)
         If IsNothingObjectSelected Then
             Exit Sub
@@ -130,7 +118,7 @@ Partial Public Class RepositorySource
         LoadChildNodes(e.Node)
     End Sub
 
-    Private Sub Me_NodeMouseClick(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub Me_NodeMouseClick(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles Me.NodeMouseClick
         Dim location As Point
         Dim IsRightClick As Boolean
         Dim IsNothingObjectSelected As Boolean
@@ -172,7 +160,7 @@ Partial Public Class RepositorySource
         End If
     End Sub
 
-    Private Sub Me_NodeMouseDoubleClick(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub Me_NodeMouseDoubleClick(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles Me.NodeMouseDoubleClick
         Dim IsLeftClick As Boolean
         Dim IsNothingObjectSelected As Boolean
 

@@ -7,7 +7,7 @@ Partial Public Class RepositorySource
 
 #Region " Internal TreeView Event Procedures "
 
-    Private Sub Me_AfterLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs)
+    Private Sub Me_AfterLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs) Handles Me.AfterLabelEdit
         Dim mReportGroup As ReportGroup
         Dim mReport As Report
         Dim mReportErrorInfo As ApplicationError
@@ -54,12 +54,12 @@ Partial Public Class RepositorySource
                     e.CancelEdit = True
                 End If
 
-                mResult = Not mReportGroup.Repository.IsConnected
+                mResult = Not mReportGroup.Repository.Authenticated
                 If mResult Then
                     e.CancelEdit = True
                 End If
 
-                mResult = Not mReportGroup.Repository.CanEdit
+                mResult = Not mReportGroup.Repository.IsAdmin
                 If mResult Then
                     e.CancelEdit = True
                 End If
@@ -88,12 +88,12 @@ Partial Public Class RepositorySource
                     e.CancelEdit = True
                 End If
 
-                mResult = Not mReport.Repository.IsConnected
+                mResult = Not mReport.Repository.Authenticated
                 If mResult Then
                     e.CancelEdit = True
                 End If
 
-                mResult = Not mReport.Repository.CanEdit
+                mResult = Not mReport.Repository.IsAdmin
                 If mResult Then
                     e.CancelEdit = True
                 End If
@@ -115,7 +115,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub Me_BeforeLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs)
+    Private Sub Me_BeforeLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs) Handles Me.BeforeLabelEdit
         Dim mCheckNode As Boolean
 
         mCheckNode = e.Node Is Nothing
@@ -182,7 +182,7 @@ Partial Public Class RepositorySource
     Private Sub AddServer(ByRef MyServer As PowerPanelsRepository)
         Dim mServerNode As TreeNode
 
-        mServerNode = New TreeNode(MyServer.Text)
+        mServerNode = New TreeNode(MyServer.DisplayName)
         mServerNode.ImageIndex = 1
         mServerNode.SelectedImageIndex = 1
         mServerNode.Tag = MyServer
@@ -196,7 +196,7 @@ Partial Public Class RepositorySource
     Private Sub AddReportGroup(ByRef MyRootNode As TreeNode, ByVal MyReportGroup As ReportGroup)
         Dim mReportGroupNode As TreeNode
 
-        mReportGroupNode = New TreeNode(MyReportGroup.Text)
+        mReportGroupNode = New TreeNode(MyReportGroup.ObjectName)
         ' These indices refer to the tree's ImageList, and a group shows a different image when
         ' selected.
         mReportGroupNode.ImageIndex = 9

@@ -31,15 +31,15 @@ Partial Public Class RepositorySource
         Dim MyPowerPanelsRepository As PowerPanelsRepository
         Dim MyApplicationError As ApplicationError
         Dim MyRepositoryGroupNode As TreeNode
-        Dim MyRepositoryGroup As ReportGroup
-        Dim MyReportGroups As ReportGroups
+        Dim MyRepositoryGroup As Global.PowerPanels.Repositories.ReportGroup
+        Dim MyReportGroups As Global.PowerPanels.Repositories.ReportGroups
         Dim MyReportGroupNode As TreeNode
-        Dim MyReportGroup As ReportGroup
-        Dim MyParentGroup As ReportGroup
-        Dim MyChildGroups As ReportGroups
+        Dim MyReportGroup As Global.PowerPanels.Repositories.ReportGroup
+        Dim MyParentGroup As Global.PowerPanels.Repositories.ReportGroup
+        Dim MyChildGroups As Global.PowerPanels.Repositories.ReportGroups
         Dim MyReports As Reports
         Dim MyChildGroupNode As TreeNode
-        Dim MyChildGroup As ReportGroup
+        Dim MyChildGroup As Global.PowerPanels.Repositories.ReportGroup
         Dim MyReportNode As TreeNode
         Dim MyReport As Report
         Dim MyLoop As Boolean
@@ -65,7 +65,7 @@ Partial Public Class RepositorySource
 
                 ' Sign-in runs only on the first expansion. Later expansions read ReportGroups
                 ' from the repository without signing in again.
-                MyLoop = Not MyPowerPanelsRepository.IsAuthenticated
+                MyLoop = Not MyPowerPanelsRepository.Authenticated
 
                 If MyLoop Then
                     MyApplicationError = Nothing
@@ -79,7 +79,7 @@ Partial Public Class RepositorySource
                         If MyLoop Then
 
                             ' As this is an internal function, this is the parent level.
-                            Dim MyAuthenticatedGroups As ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, ReportGroups)
+                            Dim MyAuthenticatedGroups As Global.PowerPanels.Repositories.ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
 
                             MyLoop = Not (MyAuthenticatedGroups Is Nothing) AndAlso MyAuthenticatedGroups.Count > 0
 
@@ -106,7 +106,7 @@ Partial Public Class RepositorySource
                     Catch ex As Exception
                     End Try
                 Else
-                    MyReportGroups = CType(MyPowerPanelsRepository.ReportGroups, ReportGroups)
+                    MyReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
 
                     For Each MyReportGroup In MyReportGroups
                         'Add parent node, and also add a dummy node to address the + and - signs of parent node
@@ -133,10 +133,10 @@ Partial Public Class RepositorySource
 
             ' Subgroups are added before reports, so they list first. Unlike a repository, an
             ' empty group is left with no children.
-            Case MyParentNode.Tag.GetType() Is GetType(ReportGroup)
-                MyParentGroup = CType(MyParentNode.Tag, ReportGroup)
+            Case MyParentNode.Tag.GetType() Is GetType(Global.PowerPanels.Repositories.ReportGroup)
+                MyParentGroup = CType(MyParentNode.Tag, Global.PowerPanels.Repositories.ReportGroup)
 
-                MyChildGroups = CType(MyParentGroup.ReportGroups, ReportGroups)
+                MyChildGroups = CType(MyParentGroup.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
 
                 MyLoop = Not (MyChildGroups Is Nothing) AndAlso MyChildGroups.Count > 0
 
@@ -189,16 +189,16 @@ Partial Public Class RepositorySource
         MyPowerPanelsRepository = Nothing
         MyApplicationError = Nothing
 
-        MyForm = New FormConnectToRepository(Me.ParentReportForm.ImageList, Me.ParentReportForm.HelpNameSpace)
+        MyForm = New FormConnectToRepository(Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
         ' The dialog is disposed in Finally even if it throws. The repository is read from it
         ' before disposal.
         Try
-            MyForm.SetParentControl(Me)
-            MyLoop = MyForm.ShowDialogExtended
+            MyForm.ShowDialog(Me)
+            MyLoop = MyForm.DialogOk
 
             If MyLoop Then
-                MyPowerPanelsRepository = CType(MyForm.RepositoryObject, PowerPanelsRepository)
+                MyPowerPanelsRepository = CType(MyForm.Repository, PowerPanelsRepository)
             End If
 
         Finally
@@ -214,7 +214,7 @@ Partial Public Class RepositorySource
 
         If MyLoop Then
             ' The server appears in the tree only after the solution client accepts it.
-            MyRegistered = CType(Me.ParentReportForm.SolutionClient, SolutionClient).RegisterPowerPanelsRepository(MyPowerPanelsRepository, MyApplicationError)
+            MyRegistered = CType(Me.Caller.SolutionClient, SolutionClient).RegisterPowerPanelsRepository(MyPowerPanelsRepository, MyApplicationError)
 
             If MyRegistered Then
                 Me.AddServer(MyPowerPanelsRepository)
@@ -223,14 +223,14 @@ Partial Public Class RepositorySource
                 MyRegistered = Not MyApplicationError Is Nothing
 
                 If MyRegistered Then
-                    Cydalio.Win.Controls.MessageBoxEx.Show(MyApplicationError.Description, MyApplicationError.Source, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(MyApplicationError.Description, MyApplicationError.Source, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             End If
         End If
 
     End Sub
 
-    Private Sub OnMenuRegister(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuRegister(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuRegister.Click
         Me.RegisterPowerPanelsRepository()
     End Sub
 
@@ -238,7 +238,7 @@ Partial Public Class RepositorySource
     ''' Signs in again on every call, even if the repository is already authenticated, and then
     ''' reloads its report groups.
     ''' </summary>
-    Private Sub OnMenuConnect(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuConnect(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuConnect.Click
         Dim MyPowerPanelsRepository As PowerPanelsRepository
         Dim MyLoop As Boolean
 
@@ -264,7 +264,7 @@ Partial Public Class RepositorySource
 
         ' The Try below catches every exception, so the status and cursor reset after it run on
         ' every path past this point.
-        CType(Me.ParentReportForm, IStatusBar).SetPanelProgress("Connecting to the Report Server '" & MyPowerPanelsRepository.ServerName & "'", True)
+        CType(Me.Caller, IStatusBar).SetPanelProgress("Connecting to the Report Server '" & MyPowerPanelsRepository.ServerName & "'", True)
 
         Try
             Dim MyAuthenticationError As ApplicationError = Nothing
@@ -277,13 +277,13 @@ Partial Public Class RepositorySource
                 ' nodes already shown.
                 mvarSelectedNode.Nodes.Clear()
 
-                Dim MyReportGroups As ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, ReportGroups)
+                Dim MyReportGroups As Global.PowerPanels.Repositories.ReportGroups = CType(MyPowerPanelsRepository.ReportGroups, Global.PowerPanels.Repositories.ReportGroups)
 
                 MyLoop = Not (MyReportGroups Is Nothing) AndAlso MyReportGroups.Count > 0
 
                 If MyLoop Then
 
-                    Dim MyReportGroup As ReportGroup
+                    Dim MyReportGroup As Global.PowerPanels.Repositories.ReportGroup
                     Dim MyReportGroupNode As TreeNode
 
                     For Each MyReportGroup In MyReportGroups
@@ -316,7 +316,7 @@ Partial Public Class RepositorySource
         Catch ex As Exception
         End Try
 
-        CType(Me.ParentReportForm, IStatusBar).SetPanelProgress("", False)
+        CType(Me.Caller, IStatusBar).SetPanelProgress("", False)
 
         Me.Cursor = Cursors.Default
 

@@ -11,7 +11,7 @@ Partial Public Class RepositorySource
     Inherits TreeView
 #Region " Context Menu Items "
 
-    Private Sub OnMenuDelete(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDelete(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuDelete.Click
 
         Dim lError As ErrorInfo.ApplicationError = Nothing
         Dim ReportGroup As ReportGroup
@@ -33,7 +33,7 @@ Partial Public Class RepositorySource
                 '
                 ReportGroup = CType(Me.SelectedNode.Tag, ReportGroup)
 
-                ReportGroupName = "'" & ReportGroup.Name & "'"
+                ReportGroupName = "'" & ReportGroup.ObjectName & "'"
                 ReportGroupName = ReportGroupName & " will be deleted permanently from the repository."
 
                 ' Button2 (No) is the default, so pressing Enter cancels the deletion.
@@ -54,15 +54,15 @@ Partial Public Class RepositorySource
                             ReportGroup.Repository.ReportGroups.Remove(ReportGroup)
                         End If
                     Else
-                        If ReportGroup.Parent.ChildGroups.Count > 0 Then
-                            ReportGroup.Parent.ChildGroups.Remove(ReportGroup)
+                        If ReportGroup.Parent.ReportGroups.Count > 0 Then
+                            ReportGroup.Parent.ReportGroups.Remove(ReportGroup)
                         End If
                     End If
 
                 Else
 
                     If lError IsNot Nothing Then
-                        MessageBox.Show(lError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(lError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
 
                 End If
@@ -74,9 +74,9 @@ Partial Public Class RepositorySource
                 Report = CType(Me.SelectedNode.Tag, Report)
                 ' A report's Parent must be a ReportGroup here, or CType throws
                 ' InvalidCastException.
-                ParentGroup = CType(Report.Parent, ReportGroup)
+                ParentGroup = CType(Report.ReportGroup, ReportGroup)
 
-                ReportName = "'" & Report.Name & "'"
+                ReportName = "'" & Report.ObjectName & "'"
                 ReportName = ReportName & " will be deleted permanently from the repository."
 
                 If MessageBox.Show(ReportName, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then Exit Sub
@@ -85,14 +85,14 @@ Partial Public Class RepositorySource
 
                     Me.SelectedNode.Remove()
 
-                    If ParentGroup.ChildReports.Count > 0 Then
-                        ParentGroup.ChildReports.Remove(Report)
+                    If ParentGroup.Reports.Count > 0 Then
+                        ParentGroup.Reports.Remove(Report)
                     End If
 
                 Else
 
                     If lError IsNot Nothing Then
-                        MessageBox.Show(lError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(lError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
 
                 End If
@@ -101,7 +101,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub OnMenuDisconnect(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDisconnect(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuDisconnect.Click
 
         If Me.SelectedNode Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
@@ -116,7 +116,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub OnMenuRepositorySettings(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuRepositorySettings(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuRepositorySettings.Click
 
         Dim lRepository As PowerPanelsRepository
 
@@ -139,7 +139,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub OnMenuExecute(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuExecute(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuExecute.Click
 
         If Me.SelectedNode Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
@@ -150,7 +150,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub OnMenuRefresh(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuRefresh(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuRefresh.Click
 
         Dim lError As ErrorInfo.ApplicationError = Nothing
 
@@ -172,7 +172,7 @@ Partial Public Class RepositorySource
 
     End Sub
 
-    Private Sub OnMenuRename(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuRename(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuRename.Click
 
         If Me.SelectedNode Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub

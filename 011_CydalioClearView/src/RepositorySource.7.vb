@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Partial Public Class RepositorySource
     Inherits TreeView
 
-    Private Sub OnMenuNewReportGroup(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub OnMenuNewReportGroup(ByVal MySender As Object, ByVal e As EventArgs) Handles MenuNewReportGroup.Click
         Dim myError As ApplicationError = Nothing
         If Me.SelectedNode Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
@@ -16,29 +16,29 @@ Partial Public Class RepositorySource
             ' ReportGroup in Tag matches no case and nothing happens.
             Case Me.SelectedNode.Tag.GetType() Is GetType(PowerPanelsRepository)
                 Dim newReportGroup As ReportGroup = Nothing
-                Dim myNewGroup As New FormRepositoryReportGroup(CType(Me.SelectedNode.Tag, PowerPanelsRepository), Me.ParentExplorer.ImageList, Me.ParentExplorer.ShowPrivate)
+                Dim myNewGroup As New FormRepositoryReportGroup(CType(Me.SelectedNode.Tag, PowerPanelsRepository), Me.Caller.ImageList16, Me.Caller.ColorSchema)
                 Try
                     myNewGroup.ShowDialog()
                     ' The new group is read only when the dialog was accepted; the Finally block
                     ' disposes the form even if ShowDialog throws.
-                    If myNewGroup.Accepted Then newReportGroup = myNewGroup.ReportGroup
+                    If myNewGroup.DialogOk Then newReportGroup = myNewGroup.ReportGroup
                     myNewGroup.Close()
                 Finally
                     If Not myNewGroup Is Nothing Then
                         myNewGroup.Dispose()
                     End If
                 End Try
-                If (Not newReportGroup Is Nothing) Then AddNewReportGroup(newReportGroup)
+                If (Not newReportGroup Is Nothing) Then AddReportGroup(newReportGroup)
             Case Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup)
                 Dim newReportGroup As ReportGroup = Nothing
                 Dim parentReportGroup As ReportGroup = Nothing
                 Dim selectedReportGroup As ReportGroup = CType(Me.SelectedNode.Tag, ReportGroup)
-                Dim myNewGroup As New FormRepositoryReportGroup(selectedReportGroup, Me.ParentExplorer.ImageList, Me.ParentExplorer.ShowPrivate)
+                Dim myNewGroup As New FormRepositoryReportGroup(selectedReportGroup, Me.Caller.ImageList16, Me.Caller.ColorSchema)
                 Try
                     myNewGroup.ShowDialog()
-                    If myNewGroup.Accepted Then
+                    If myNewGroup.DialogOk Then
                         newReportGroup = myNewGroup.ReportGroup
-                        parentReportGroup = myNewGroup.ParentReportGroup
+                        parentReportGroup = myNewGroup.ParentGroup
                     End If
                     myNewGroup.Close()
                 Finally
@@ -46,11 +46,11 @@ Partial Public Class RepositorySource
                         myNewGroup.Dispose()
                     End If
                 End Try
-                If (Not newReportGroup Is Nothing) Then AddNewReportGroup(newReportGroup)
+                If (Not newReportGroup Is Nothing) Then AddReportGroup(newReportGroup)
         End Select
     End Sub
 
-    Private Sub OnMenuShareWith(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub OnMenuShareWith(ByVal MySender As Object, ByVal e As EventArgs) Handles MenuShareWith.Click
         If Me.SelectedNode Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
 
@@ -60,19 +60,19 @@ Partial Public Class RepositorySource
         Select Case True
             Case Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup)
                 MyReportGroup = CType(Me.SelectedNode.Tag, ReportGroup)
-                myRepository = MyReportGroup.GetRepository
+                myRepository = MyReportGroup.Repository
             Case Me.SelectedNode.Tag.GetType() Is GetType(Report)
                 MyReport = CType(Me.SelectedNode.Tag, Report)
-                myRepository = MyReport.GetRepository
+                myRepository = MyReport.Repository
         End Select
         ' Exits when Tag is neither a ReportGroup nor a Report, since no repository was resolved.
         If myRepository Is Nothing Then Exit Sub
 
         Dim selectedObjects As List(Of Object) = Nothing
-        Dim myNewUserGroup As FormSelectRepositoryUserOrUserGroup = New FormSelectRepositoryUserOrUserGroup(myRepository, Me.ParentExplorer.ImageList, Me.ParentExplorer.ShowPrivate)
+        Dim myNewUserGroup As FormSelectRepositoryUserOrUserGroup = New FormSelectRepositoryUserOrUserGroup(myRepository, Me.Caller.ImageList16, Me.Caller.ColorSchema)
         Try
             myNewUserGroup.ShowDialog(Me)
-            If myNewUserGroup.Selected() Then selectedObjects = myNewUserGroup.SelectedObjects
+            If myNewUserGroup.DialogOk Then selectedObjects = myNewUserGroup.SelectedObjects
         Finally
             If Not myNewUserGroup Is Nothing Then
                 myNewUserGroup.Dispose()

@@ -34,13 +34,13 @@ Partial Public Class RepositorySource
     Friend Sub AddReportGroup(ByVal MyReportGroup As Global.PowerPanels.Repositories.ReportGroup)
         Dim Matched As Boolean
         Dim MyNode As TreeNode
-        Dim MyClearViewReportGroup As ReportGroup
+        Dim MyClearViewReportGroup As Global.PowerPanels.Repositories.ReportGroup
         Dim MyNewNode As TreeNode
         If MyReportGroup Is Nothing Then
             Exit Sub
         End If
         ' A group without a parent is never added here.
-        If MyReportGroup.ParentReportGroup Is Nothing Then
+        If MyReportGroup.Parent Is Nothing Then
             Exit Sub
         End If
         ' Must be reset before each search, because FindParentNode returns at once while this
@@ -51,18 +51,18 @@ Partial Public Class RepositorySource
             Matched = False
             If mvarFindNode.Nodes.Count > 0 Then
                 For Each MyNode In mvarFindNode.Nodes
-                    If Not MyNode.Tag Is Nothing AndAlso MyNode.Tag.GetType Is GetType(ReportGroup) Then  'A report group node in my current node
-                        MyClearViewReportGroup = CType(MyNode.Tag, ReportGroup)
+                    If Not MyNode.Tag Is Nothing AndAlso MyNode.Tag.GetType Is GetType(Global.PowerPanels.Repositories.ReportGroup) Then  'A report group node in my current node
+                        MyClearViewReportGroup = CType(MyNode.Tag, Global.PowerPanels.Repositories.ReportGroup)
                         ' Duplicates are detected case-insensitively, so "Sales" is not added
                         ' beside "SALES".
-                        If MyReportGroup.Name.ToUpper.Equals(MyClearViewReportGroup.Name.ToUpper) Then  'Check whether the report group has been inserted earlier
+                        If MyReportGroup.ObjectName.ToUpper.Equals(MyClearViewReportGroup.ObjectName.ToUpper) Then  'Check whether the report group has been inserted earlier
                             Matched = True
                         End If
                     End If
                 Next
             End If
             If Not Matched Then
-                MyNewNode = New TreeNode(MyReportGroup.Name)
+                MyNewNode = New TreeNode(MyReportGroup.ObjectName)
                 MyNewNode.ImageIndex = 9
                 MyNewNode.SelectedImageIndex = 10
                 MyNewNode.Tag = MyReportGroup
@@ -94,11 +94,11 @@ Partial Public Class RepositorySource
                     If Not mvarNode.IsExpanded Then
                         mvarNode.Expand()
                     End If
-                ElseIf mvarNode.Tag.GetType Is GetType(ReportGroup) Then
-                    mvarNodeName = CType(mvarNode.Tag, ReportGroup).Name
+                ElseIf mvarNode.Tag.GetType Is GetType(Global.PowerPanels.Repositories.ReportGroup) Then
+                    mvarNodeName = CType(mvarNode.Tag, Global.PowerPanels.Repositories.ReportGroup).ObjectName
                     ' The parent is matched by name only, case-insensitively; the first match
                     ' in depth-first order wins.
-                    If MySource.ParentReportGroup.Name.ToUpper.Equals(mvarNodeName.ToUpper) Then
+                    If MySource.Parent.ObjectName.ToUpper.Equals(mvarNodeName.ToUpper) Then
                         If Not mvarNode.IsExpanded Then
                             'Child nodes not yet initialised for the report group
                             If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
@@ -109,7 +109,7 @@ Partial Public Class RepositorySource
                         End If
                         mvarFindNode = mvarNode
                         Exit Sub
-                    ElseIf MySource.Name.ToUpper.StartsWith(mvarNodeName.ToUpper) Then
+                    ElseIf MySource.ObjectName.ToUpper.StartsWith(mvarNodeName.ToUpper) Then
                         If Not mvarNode.IsExpanded Then
                             If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
                                 mvarNode.Nodes.Clear()
