@@ -44,7 +44,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
         Dim p As Cydalio.OlapParser.ParserBuilder
-        p = myPivotTable.SlicerSource
+        p = myPivotTable.ParserBuilder
         bCheck = (p Is Nothing)
         If bCheck Then
             Exit Sub

@@ -179,7 +179,7 @@ Partial Public Class PowerPanels
         If objPivot.IsDrillEnabled Then
             objPivot.Reconnect()
         End If
-        objPivot.PerformEvent(PivotTableOperations.Reconnect, Nothing)
+        objPivot.DoThisOperation(PivotTableOperations.ConnectToCube, Nothing)
 
     End Sub
 

@@ -30,7 +30,7 @@ Partial Public Class PowerPanels
             Try
                 With MyDialog
                     If .ShowDialog(Me) = DialogResult.OK Then
-                        Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.PivotTableSetMeasureFormatting, MyMeasure)
+                        Me.PivotTable.DoThisOperation(PivotTableOperations.Format, MyMeasure)
                     End If
                 End With
             Finally
@@ -64,11 +64,11 @@ Partial Public Class PowerPanels
             RBIconSetsSet.Checked = False
 
             If MySender Is RBIconSetsNone Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveIconSet, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.IconSets_None, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsSeries Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSeries, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.IconSets_Series, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsSet Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyIconSetToSet, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.IconSets_Set, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBIconSetsView Then
                 ' The View button applies no formatting. It shows the conditional explorer for
                 ' this measure and leaves before the toggle resync.
@@ -108,11 +108,11 @@ Partial Public Class PowerPanels
             RBDataBarsSet.Checked = False
 
             If MySender Is RBDataBarsNone Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.RemoveDatabar, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.DataBars_None, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBDataBarsSeries Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSeries, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.DataBars_Series, Me.PivotTable.SelectedObject)
             ElseIf MySender Is RBDataBarsSet Then
-                Me.PivotTable.ApplyPivotFormatting(PivotTableOperations.ApplyDatabarToSet, Me.PivotTable.SelectedObject)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.DataBars_Set, Me.PivotTable.SelectedObject)
             End If
 
             ' The data bar scope is read back from the measure after the operation, so the toggles

@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
             If PowerMDXDesigner.DialogOk Then
                 ' The MDX is read before disposal, and the pivot table is re-rendered only when
                 ' the designer was accepted.
-                PivotTable.RenderData(PowerMDXDesigner.MDX)
+                PivotTable.ExecuteQuery(PowerMDXDesigner.MDX)
             End If
 
         Finally

@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
         ' With no pivot table present, the click does nothing.
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.EditRowAxisFunction, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.RowAxisFunction_Edit, MyButton.Tag)
     End Sub
 
     '=================Remove Row Axis Function ============================
@@ -45,7 +45,7 @@ Partial Public Class PowerPanels
 
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.RemoveRowAxisFunction, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.RowAxisFunction_Remove, MyButton.Tag)
 
     End Sub
 
@@ -65,7 +65,7 @@ Partial Public Class PowerPanels
 
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.EditColumnAxisFunction, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.ColumnAxisFunction_Edit, MyButton.Tag)
     End Sub
 
     '=================Remove Column Axis Function ============================
@@ -84,7 +84,7 @@ Partial Public Class PowerPanels
 
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.RemoveColumnAxisFunction, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.ColumnAxisFunction_Remove, MyButton.Tag)
 
     End Sub
 
@@ -106,7 +106,7 @@ Partial Public Class PowerPanels
 
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.ExportLocalRepositoryAsSet, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.ExportCalculatedSet_Local, MyButton.Tag)
     End Sub
 
     '=================Export Local Repository As Named Set============================
@@ -125,7 +125,7 @@ Partial Public Class PowerPanels
 
         If Me.PivotTable Is Nothing Then Return
 
-        Me.PivotTable.TriggerAxisHierarchyFunction(Cydalio.Win.OLAP.PivotTableOperations.ExportLocalRepositoryAsNamedSet, MyButton.Tag)
+        Me.PivotTable.DoThisOperation(Cydalio.Win.OLAP.PivotTableOperations.ExportNamedSet_Local, MyButton.Tag)
     End Sub
 
 #End Region

@@ -192,7 +192,7 @@ Namespace Global.Cydalio.ClearView
                     ' split on "|". For example, "A|B||C" tries A, B and C, skipping the empty
                     ' piece. Names that the sender's measures do not contain are dropped without
                     ' notice.
-                    MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraphQuery.UniqueName), PivotMeasure)
+                    MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Item(MyPivotGraphQuery.UniqueName), PivotMeasure)
 
                     If MyPivotMeasure Is Nothing Then
                         MyUniqueNames = MyPivotGraphQuery.UniqueName.Split("|"c)
@@ -200,8 +200,8 @@ Namespace Global.Cydalio.ClearView
                         If MyUniqueNames IsNot Nothing AndAlso MyUniqueNames.Length > 0 Then
                             For Each MyUniqueName As String In MyUniqueNames
                                 If Not String.IsNullOrEmpty(MyUniqueName) Then
-                                    If MySender.PivotData.PivotMeasures.Find(MyUniqueName) IsNot Nothing Then
-                                        MyPivotMeasures.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName))
+                                    If MySender.PivotData.PivotMeasures.Item(MyUniqueName) IsNot Nothing Then
+                                        MyPivotMeasures.Add(MySender.PivotData.PivotMeasures.Item(MyUniqueName))
                                     End If
                                 End If
                             Next
@@ -215,7 +215,7 @@ Namespace Global.Cydalio.ClearView
                     MyPivotMeasures2 = New PivotMeasures
 
                     If Not String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName2) Then
-                        MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraphQuery.UniqueName2), PivotMeasure)
+                        MyPivotMeasure = CType(MySender.PivotData.PivotMeasures.Item(MyPivotGraphQuery.UniqueName2), PivotMeasure)
 
                         If MyPivotMeasure Is Nothing Then
                             MyUniqueNames2 = MyPivotGraphQuery.UniqueName2.Split("|"c)
@@ -223,8 +223,8 @@ Namespace Global.Cydalio.ClearView
                             If MyUniqueNames2 IsNot Nothing AndAlso MyUniqueNames2.Length > 0 Then
                                 For Each MyUniqueName2 As String In MyUniqueNames2
                                     If Not String.IsNullOrEmpty(MyUniqueName2) Then
-                                        If MySender.PivotData.PivotMeasures.Find(MyUniqueName2) IsNot Nothing Then
-                                            MyPivotMeasures2.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName2))
+                                        If MySender.PivotData.PivotMeasures.Item(MyUniqueName2) IsNot Nothing Then
+                                            MyPivotMeasures2.Add(MySender.PivotData.PivotMeasures.Item(MyUniqueName2))
                                         End If
                                     End If
                                 Next
@@ -259,7 +259,7 @@ Namespace Global.Cydalio.ClearView
                         MyPivotGraph.SetOwnerPanel(MyGraphPanel)
                         ' The graph is attached to its owner panel and added to its contents
                         ' before Execute runs.
-                        MyGraphPanel.Contents.Add(MyPivotGraph)
+                        MyGraphPanel.Controls.Add(MyPivotGraph)
                         MyPivotGraph.Execute()
                     End If
 
@@ -303,7 +303,7 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     MyPivotMeasures3D = New PivotMeasures
-                    MyPivotMeasure3D = CType(MySender.PivotData.PivotMeasures.Find(MyPivotGraph3DQuery.UniqueName), PivotMeasure)
+                    MyPivotMeasure3D = CType(MySender.PivotData.PivotMeasures.Item(MyPivotGraph3DQuery.UniqueName), PivotMeasure)
 
                     ' Unlike the 2D path, a directly found measure is not put into the list. It is
                     ' passed to its own CreateGraph3D overload below, and there is no second
@@ -314,8 +314,8 @@ Namespace Global.Cydalio.ClearView
                         If MyUniqueNames3D IsNot Nothing AndAlso MyUniqueNames3D.Length > 0 Then
                             For Each MyUniqueName3D As String In MyUniqueNames3D
                                 If Not String.IsNullOrEmpty(MyUniqueName3D) Then
-                                    If MySender.PivotData.PivotMeasures.Find(MyUniqueName3D) IsNot Nothing Then
-                                        MyPivotMeasures3D.Add(MySender.PivotData.PivotMeasures.Find(MyUniqueName3D))
+                                    If MySender.PivotData.PivotMeasures.Item(MyUniqueName3D) IsNot Nothing Then
+                                        MyPivotMeasures3D.Add(MySender.PivotData.PivotMeasures.Item(MyUniqueName3D))
                                     End If
                                 End If
                             Next
@@ -341,7 +341,7 @@ Namespace Global.Cydalio.ClearView
                         MyPivotGraph3D.ImageList16 = ImageList16
                         MyPivotGraph3D.Initialise()
                         MyPivotGraph3D.SetOwnerPanel(MyGraph3DPanel)
-                        MyGraph3DPanel.Contents.Add(MyPivotGraph3D)
+                        MyGraph3DPanel.Controls.Add(MyPivotGraph3D)
                         MyPivotGraph3D.Execute()
                     End If
 
@@ -396,11 +396,11 @@ Namespace Global.Cydalio.ClearView
                                         ' Only the first content item of each linked panel is
                                         ' considered. Empty panels, and panels whose first item is
                                         ' not a PivotTable, are skipped.
-                                        If MyCascadePanel.Contents.Count <= 0 Then
+                                        If MyCascadePanel.Controls.Count <= 0 Then
                                             Continue For
                                         End If
 
-                                        Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Contents(0), PivotTable)
+                                        Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Controls(0), PivotTable)
 
                                         If MyCascadePivotTable IsNot Nothing Then
                                             MyCascadePivotTable.ApplyCascadeMember(MyMember, MyDBHierarchies)
@@ -438,11 +438,11 @@ Namespace Global.Cydalio.ClearView
                                     MySender.PrepareHierarchies(MyDBHierarchies, MySelectedMember)
 
                                     For Each MyCascadePanel As SmartPanel In MyCascadePanels
-                                        If MyCascadePanel.Contents.Count <= 0 Then
+                                        If MyCascadePanel.Controls.Count <= 0 Then
                                             Continue For
                                         End If
 
-                                        Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Contents(0), PivotTable)
+                                        Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Controls(0), PivotTable)
 
                                         If MyCascadePivotTable IsNot Nothing Then
                                             MyCascadePivotTable.ApplyCascadeMembers(MyMembers, MyDBHierarchies)
