@@ -134,29 +134,6 @@ Partial Public Class PowerWindow
     Private WithEvents mvarSnapshotExplorer As SnapshotExplorer
 #End Region
 
-    Public Sub New(ByRef MyCaller As IPowerPanel, ByVal MyReportSheets As ReportSheetTypes)
-        InitializeComponent()
-        Me.InitControls()
-        Me.LoadReportSheets(MyReportSheets)
-
-        AddHandler Me.RibbonTabMain.TabSelected, AddressOf OnRibbonTabSelected
-        AddHandler Me.RibbonTabHome.TabSelected, AddressOf OnRibbonTabSelected
-        AddHandler Me.RibbonTabView.TabSelected, AddressOf OnRibbonTabSelected
-        AddHandler Me.RibbonTabInsert.TabSelected, AddressOf OnRibbonTabSelected
-
-        Me.DockPanelCube.Visible = True
-        Me.mvarCaller = MyCaller
-        ' Set before InitLayout runs, so border events raised during layout are ignored.
-        Me.mvarFirstPass = True
-
-        Me.InitLayout()
-        AddHandler Me.KeyDown, AddressOf OnMe_KeyDown
-        AddHandler Me.Closing, AddressOf OnMeClosing
-        AddHandler MyTabPage.TabSelected, AddressOf OnRibbonTabSelected
-        AddHandler MyTabFormat.TabSelected, AddressOf OnRibbonTabSelected
-        AddHandler MyTabData.TabSelected, AddressOf OnRibbonTabSelected
-    End Sub
-
     ''' <summary>
     ''' Returns the panel given to the constructor.
     ''' </summary>
