@@ -1,6 +1,7 @@
 Partial Class CommentSource
     Inherits System.Windows.Forms.UserControl
 
+    Private components As System.ComponentModel.IContainer
 
     Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
     Protected Friend WithEvents PopupMenu As System.Windows.Forms.ContextMenuStrip
