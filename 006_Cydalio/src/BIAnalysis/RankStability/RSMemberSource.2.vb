@@ -10,21 +10,6 @@ Namespace BIAnalysis.RankStability
         Inherits UserControl
         Implements IColorSchema
 
-        Public Sub New(ByVal MyColorSchema As ColorSchemaEnum)
-
-            ' This call is required by the Windows Form Designer.
-            InitializeComponent()
-
-            ' Add any initialization after the InitializeComponent() call.
-            Me.dtpBegin.Format = DateTimePickerFormat.Custom
-
-            Me.WaitIndicator1.Visible = False
-
-            ' Runs after InitializeComponent so the designer-created controls exist when the
-            ' scheme is applied.
-            setColorSchema(MyColorSchema)
-        End Sub
-
         ''' <summary>
         ''' Removes every row and column, fixed ones included; exceptions are swallowed, so a grid
         ''' may stay partly cleared.

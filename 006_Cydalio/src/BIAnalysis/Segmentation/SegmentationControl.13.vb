@@ -80,8 +80,6 @@ Namespace BIAnalysis.Segmentation
                                         myGradientMode = LinearGradientMode.Vertical
                                     ElseIf myValue = LinearGradientMode.Horizontal.ToString.ToUpper Then
                                         myGradientMode = LinearGradientMode.Horizontal
-                                    ElseIf myValue = LinearGradientMode.Centered.ToString.ToUpper Then
-                                        myGradientMode = LinearGradientMode.Centered
                                     End If
 
                                 End If
@@ -124,74 +122,6 @@ Namespace BIAnalysis.Segmentation
             Return MyString
 
         End Function
-
-        ''' <summary>
-        ''' Colours every node by its status from NodeColors. An empty colour leaves that node's
-        ''' current BackColor as it is, and statuses not listed here are never recoloured.
-        ''' </summary>
-        Public Sub SetNodeProperties()
-
-            If mvarSegmentationLevels Is Nothing Then Exit Sub
-
-            If mvarSegmentationLevels.Count < 0 Then Exit Sub
-
-            If NodeColors Is Nothing Then Exit Sub
-
-            For Each oSegmentationLevel As SegmentationLevel In mvarSegmentationLevels
-
-                If Not oSegmentationLevel.SegmentationNodes Is Nothing AndAlso oSegmentationLevel.SegmentationNodes.Count > 0 Then
-
-                    For Each oSegmentationNode As SegmentationNode In oSegmentationLevel.SegmentationNodes
-
-                        Select Case oSegmentationNode.NodeStatus
-
-                            Case SANodeStatusEnum.Normal
-
-                                If Not NodeColors.NormalColor.IsEmpty Then
-                                    oSegmentationNode.BackColor = NodeColors.NormalColor
-                                End If
-
-                            Case SANodeStatusEnum.Selected
-
-                                If Not NodeColors.SelectedColor.IsEmpty Then
-                                    oSegmentationNode.BackColor = NodeColors.SelectedColor
-                                End If
-
-                            Case SANodeStatusEnum.Filtered
-
-                                If Not NodeColors.FilteredColor.IsEmpty Then
-
-                                    ' A filtered parent node shows the selected colour instead of
-                                    ' the filtered one. This happens only when both FilteredColor
-                                    ' and SelectedColor are set.
-                                    If oSegmentationNode.NodeType = SANodeTypeEnum.Parent Then
-                                        If Not NodeColors.SelectedColor.IsEmpty Then
-                                            oSegmentationNode.BackColor = NodeColors.SelectedColor
-                                        End If
-                                    Else
-                                        oSegmentationNode.BackColor = NodeColors.FilteredColor
-                                    End If
-
-                                End If
-
-                            Case SANodeStatusEnum.Highlighted
-
-                                If Not NodeColors.HighlightColor.IsEmpty Then
-                                    oSegmentationNode.BackColor = NodeColors.HighlightColor
-                                End If
-
-                        End Select
-
-                    Next oSegmentationNode
-                End If
-            Next oSegmentationLevel
-
-            Refresh()
-
-            ' Passing True also invalidates child controls, so they repaint with the new colours.
-            Invalidate(True)
-
-        End Sub
 
 #End Region
 
@@ -292,10 +222,10 @@ Namespace BIAnalysis.Segmentation
         Public ReadOnly Property Cube As Cydalio.Connectors.Olap.Cube
             Get
 
-                ' Returns Nothing until a server is assigned.
-                If Server Is Nothing Then Return Nothing
+                ' Returns Nothing until a member is active.
+                If Me.SAData Is Nothing OrElse Me.SAData.ActiveMember Is Nothing Then Return Nothing
 
-                Return Server.Cube
+                Return Me.SAData.ActiveMember.Cube
 
             End Get
         End Property

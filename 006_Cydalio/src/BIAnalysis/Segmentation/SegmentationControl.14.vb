@@ -175,7 +175,6 @@ Namespace BIAnalysis.Segmentation
                 IsSet = (Not mvarColorSchema.Equals(MyValue))
                 If IsSet Then
                     mvarColorSchema = MyValue
-                    ApplyColorSchema()
                     ' Invalidate(True) repaints the child controls as well, so they pick up the
                     ' new colours.
                     Me.Invalidate(True)
@@ -203,10 +202,10 @@ Namespace BIAnalysis.Segmentation
                 ' PivotMeasures must be a List(Of PivotMeasure), otherwise the cast throws.
                 HasMeasures = (CType(Me.PivotMeasures, List(Of PivotMeasure)).Count > 0)
                 If HasMeasures Then
-                    ' True as soon as any measure is logical. For example, measures [plain,
+                    ' True as soon as any measure is logical (Boolean). For example, measures [plain,
                     ' logical] give True, and [plain, plain] give False.
                     For Each itm As PivotMeasure In CType(Me.PivotMeasures, List(Of PivotMeasure))
-                        HasMeasures = itm.IsLogicalMeasure
+                        HasMeasures = itm.IsBoolean
                         If HasMeasures Then
                             Return HasMeasures
                         End If
@@ -236,7 +235,7 @@ Namespace BIAnalysis.Segmentation
 
                 ' The history index is 1-based, and navigation needs at least two entries. With
                 ' Count = 3 and index 1, First and Previous are off while Next and Last are on.
-                HasMoreElements = (EditHistory.Count > 1)
+                HasMoreElements = (Me.PivotHistories.Count > 1)
                 If HasMoreElements Then
                     isEnabled = CurrentHistoryIndex > 1
                 End If
@@ -251,7 +250,7 @@ Namespace BIAnalysis.Segmentation
                 Dim isEnabled As Boolean
                 Dim HasMoreElements As Boolean
 
-                HasMoreElements = (EditHistory.Count > 1)
+                HasMoreElements = (Me.PivotHistories.Count > 1)
                 If HasMoreElements Then
                     isEnabled = CurrentHistoryIndex > 1
                 End If
@@ -266,11 +265,11 @@ Namespace BIAnalysis.Segmentation
                 Dim isEnabled As Boolean
                 Dim HasMoreElements As Boolean
 
-                HasMoreElements = (EditHistory.Count > 1)
+                HasMoreElements = (Me.PivotHistories.Count > 1)
                 If HasMoreElements Then
                     ' Next and Last are on until the index reaches Count. With Count = 3, index 3
                     ' turns them off.
-                    isEnabled = CurrentHistoryIndex < EditHistory.Count
+                    isEnabled = CurrentHistoryIndex < Me.PivotHistories.Count
                 End If
 
                 Return isEnabled
@@ -283,9 +282,9 @@ Namespace BIAnalysis.Segmentation
                 Dim isEnabled As Boolean
                 Dim HasMoreElements As Boolean
 
-                HasMoreElements = (EditHistory.Count > 1)
+                HasMoreElements = (Me.PivotHistories.Count > 1)
                 If HasMoreElements Then
-                    isEnabled = CurrentHistoryIndex < EditHistory.Count
+                    isEnabled = CurrentHistoryIndex < Me.PivotHistories.Count
                 End If
 
                 Return isEnabled
@@ -301,7 +300,7 @@ Namespace BIAnalysis.Segmentation
 
             ' Exits when the history holds one entry or none. The flag here means "nothing to move
             ' to".
-            HasMoreElements = (EditHistory.Count <= 1)
+            HasMoreElements = (Me.PivotHistories.Count <= 1)
             If HasMoreElements Then
                 Exit Sub
             End If
@@ -310,39 +309,39 @@ Namespace BIAnalysis.Segmentation
             mvarHistoryOn = False
 
             Try
-                objHistory = EditHistory(0)
+                objHistory = Me.PivotHistories(0)
                 HasMoreElements = (objHistory Is Nothing)
                 If HasMoreElements Then
                     mvarHistoryOn = True
                     Exit Sub
                 End If
 
-                HasMoreElements = (objHistory.Current Is Nothing)
+                HasMoreElements = (objHistory.Tag Is Nothing)
                 If HasMoreElements Then
                     mvarHistoryOn = True
                     Exit Sub
                 End If
 
-                ' The index comes from the entry's own Position rather than from the list slot it
+                ' The index comes from the entry's own Index rather than from the list slot it
                 ' was read from.
-                mvarCurrentHistoryIndex = objHistory.Position
+                mvarCurrentHistoryIndex = objHistory.Index
 
                 ' Set before the type test. It is cleared again if the entry cannot be restored.
                 mvarCheckSnapshot = True
-                ' This is an exact type match, so an entry whose Current is a subclass of SAData
+                ' This is an exact type match, so an entry whose Tag is a subclass of SAData
                 ' takes the Else branch and is not restored.
-                HasMoreElements = (True = (objHistory.Current.GetType Is GetType(SAData)))
+                HasMoreElements = (True = (objHistory.Tag.GetType Is GetType(SAData)))
                 If HasMoreElements Then
                     ' An entry without a DataSource keeps the current one.
                     If Not objHistory.DataSource Is Nothing Then
                         mvarDataSource = objHistory.DataSource
                     End If
-                    objSAData = objHistory.Current
+                    objSAData = objHistory.Tag
                     ' The control works on the Clone(True) result, not on the object held in the
                     ' history entry.
                     mvarSAData = objSAData.Clone(True)
 
-                    ShowStatus()
+                    ExecuteHistory()
 
                 Else
                     mvarHistoryOn = True

@@ -37,7 +37,7 @@ Namespace BIAnalysis.Segmentation
     Public Sub MoveLast() Implements IQueryHistory.MoveLast
       Dim mySAData As SAData
       If Me.PivotHistories.Count <= 1 Then Return
-      ' mvarHistoryOn is set back to True on every path that does not reach RefreshData.
+      ' mvarHistoryOn is set back to True on every path that does not reach ExecuteHistory.
       mvarHistoryOn = False
       Try
         Dim obj As Cydalio.Olap.Data.PivotHistory = Me.PivotHistories(Me.PivotHistories.Count - 1)
@@ -45,24 +45,24 @@ Namespace BIAnalysis.Segmentation
           mvarHistoryOn = True
           Return
         End If
-        If obj.Data Is Nothing Then
+        If obj.Tag Is Nothing Then
           mvarHistoryOn = True
           Return
         End If
-        mvarCurrentHistoryIndex = obj.HistoryIndex
+        mvarCurrentHistoryIndex = obj.Index
         mvarCheckSnapshot = True
         Select Case True
           ' This is an exact type match, so data of a type derived from SAData takes the Else
           ' branch.
-          Case obj.Data.GetType() Is GetType(SAData)
+          Case obj.Tag.GetType() Is GetType(SAData)
             If Not obj.DataSource Is Nothing Then
               mvarDataSource = CType(obj.DataSource, Cydalio.Solutions.DataSource)
             End If
-            mySAData = CType(obj.Data, SAData)
+            mySAData = CType(obj.Tag, SAData)
             ' The control works on the clone rather than on the object stored in the history
             ' entry.
             mvarSAData = mySAData.Clone(True)
-            RefreshData()
+            ExecuteHistory()
           Case Else
             mvarHistoryOn = True
             mvarCheckSnapshot = False
@@ -86,20 +86,20 @@ Namespace BIAnalysis.Segmentation
           mvarHistoryOn = True
           Return
         End If
-        If obj.Data Is Nothing Then
+        If obj.Tag Is Nothing Then
           mvarHistoryOn = True
           Return
         End If
-        mvarCurrentHistoryIndex = obj.HistoryIndex
+        mvarCurrentHistoryIndex = obj.Index
         mvarCheckSnapshot = True
         Select Case True
-          Case obj.Data.GetType() Is GetType(SAData)
+          Case obj.Tag.GetType() Is GetType(SAData)
             If Not obj.DataSource Is Nothing Then
               mvarDataSource = CType(obj.DataSource, Cydalio.Solutions.DataSource)
             End If
-            mySAData = CType(obj.Data, SAData)
+            mySAData = CType(obj.Tag, SAData)
             mvarSAData = mySAData.Clone(True)
-            RefreshData()
+            ExecuteHistory()
           Case Else
             mvarHistoryOn = True
             mvarCheckSnapshot = False
@@ -117,7 +117,7 @@ Namespace BIAnalysis.Segmentation
       mvarHistoryOn = False
       Try
         ' The previous entry is read at mvarCurrentHistoryIndex - 2 and the next one at
-        ' mvarCurrentHistoryIndex. This only matches if each entry's HistoryIndex is its list
+        ' mvarCurrentHistoryIndex. This only matches if each entry's Index is its list
         ' position plus one. For example, with current index 3, MovePrevious reads position 1 and
         ' MoveNext reads position 3.
         Dim obj As Cydalio.Olap.Data.PivotHistory = Me.PivotHistories(mvarCurrentHistoryIndex - 2)
@@ -125,20 +125,20 @@ Namespace BIAnalysis.Segmentation
           mvarHistoryOn = True
           Return
         End If
-        If obj.Data Is Nothing Then
+        If obj.Tag Is Nothing Then
           mvarHistoryOn = True
           Return
         End If
-        mvarCurrentHistoryIndex = obj.HistoryIndex
+        mvarCurrentHistoryIndex = obj.Index
         mvarCheckSnapshot = True
         Select Case True
-          Case obj.Data.GetType() Is GetType(SAData)
+          Case obj.Tag.GetType() Is GetType(SAData)
             If Not obj.DataSource Is Nothing Then
               mvarDataSource = CType(obj.DataSource, Cydalio.Solutions.DataSource)
             End If
-            mySAData = CType(obj.Data, SAData)
+            mySAData = CType(obj.Tag, SAData)
             mvarSAData = mySAData.Clone(True)
-            RefreshData()
+            ExecuteHistory()
           Case Else
             mvarHistoryOn = True
             mvarCheckSnapshot = False
@@ -208,28 +208,6 @@ Namespace BIAnalysis.Segmentation
       End Get
     End Property
 
-
-    Protected Sub SaveCurrentMemberGraphs(ByVal MyQuery As Cydalio.Solutions.SegmentationQuery)
-      Try
-        If Not Me.PivotGraphs Is Nothing Then
-          Dim currentNode As XmlNode
-          currentNode = CType(MyQuery.PivotGraphQueryNode, XmlNode)
-          If Not currentNode Is Nothing Then
-            SAData.CleanNode(currentNode)
-
-            Dim pivotGraphInfo As New StringBuilder(String.Empty)
-            For Each Graph As PivotGraph In Me.PivotGraphs
-              pivotGraphInfo.Append(Graph.XML)
-            Next
-
-            ' If the joined graph XML is not a well-formed fragment, this throws and the exception
-            ' is swallowed. CleanNode has already run on the node by then.
-            currentNode.InnerXml = pivotGraphInfo.ToString
-          End If
-        End If
-      Catch ex As Exception
-      End Try
-    End Sub
 
 #End Region
 

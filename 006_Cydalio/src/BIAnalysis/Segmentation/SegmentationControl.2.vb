@@ -91,10 +91,10 @@ Namespace BIAnalysis.Segmentation
 
             For Each MyLevel In mvarSegmentationLevels
                 myRect = New Rectangle(0, myTop, MyWidth, mvarLevelHeight)
-                MyLevel.Rectangle = myRect
+                MyLevel.Bounds = myRect
                 ' This placeholder has a negative size, so Contains never matches it. It replaces
                 ' any drawn area from an earlier layout.
-                MyLevel.DrawnRectangle = New Rectangle(-1, -1, -999, -999)
+                MyLevel.DrawBounds = New Rectangle(-1, -1, -999, -999)
                 ' The level Rectangle must be set before this call, because its nodes are placed
                 ' from it.
                 RecalculateSuperNodes(MyLevel)
@@ -114,24 +114,24 @@ Namespace BIAnalysis.Segmentation
             Dim myNodeRect As Rectangle
             Dim MyNode As SegmentationNode
 
-            If MyLevel.Nodes Is Nothing Then
+            If MyLevel.SegmentationNodes Is Nothing Then
                 Return
             End If
 
-            If MyLevel.Nodes.Count <= 0 Then
+            If MyLevel.SegmentationNodes.Count <= 0 Then
                 Return
             End If
 
-            myLevelRect = MyLevel.Rectangle
+            myLevelRect = MyLevel.Bounds
             myLeft = myLevelRect.X
             myTop = myLevelRect.Y + 1
 
-            For Each MyNode In MyLevel.Nodes
+            For Each MyNode In MyLevel.SegmentationNodes
                 ' Nodes take the level height minus 2, inset one pixel top and bottom.
                 ' mvarNodeHeight does not set their height.
                 myNodeRect = New Rectangle(myLeft, myTop, mvarNodeWidth, myLevelRect.Height - 2)
-                MyNode.Rectangle = myNodeRect
-                MyNode.DrawnRectangle = New Rectangle(-1, -1, -999, -999)
+                MyNode.Bounds = myNodeRect
+                MyNode.DrawBounds = New Rectangle(-1, -1, -999, -999)
                 myLeft = myLeft + mvarNodeWidth + mvarNodeHSpace
             Next 'Node in Level
 
@@ -149,11 +149,11 @@ Namespace BIAnalysis.Segmentation
             myWidth = Me.Width
 
             For Each mySALevel In mvarSegmentationLevels
-                If mySALevel.Nodes.Count > 0 Then
+                If mySALevel.SegmentationNodes.Count > 0 Then
                     ' Each node counts its trailing horizontal gap. With Medium size and no
                     ' shadow, five nodes need 5 * 168 = 840.
-                    If myWidth < mySALevel.Nodes.Count * (mvarNodeWidth + mvarNodeHSpace) Then
-                        myWidth = mySALevel.Nodes.Count * (mvarNodeWidth + mvarNodeHSpace)
+                    If myWidth < mySALevel.SegmentationNodes.Count * (mvarNodeWidth + mvarNodeHSpace) Then
+                        myWidth = mySALevel.SegmentationNodes.Count * (mvarNodeWidth + mvarNodeHSpace)
                     End If
                 End If
             Next 'Level in Segmentation
@@ -167,13 +167,13 @@ Namespace BIAnalysis.Segmentation
         ''' </summary>
         Protected Overridable Sub AddSALevel(ByVal MyLevel As SegmentationLevel)
             If Not MyLevel Is Nothing Then
-                MyLevel.Owner = Me
+                MyLevel.SegmentationControl = Me
             End If
         End Sub
 
         Protected Overridable Sub RemoveSuperLevel(ByVal MyLevel As SegmentationLevel)
             If Not MyLevel Is Nothing Then
-                MyLevel.Owner = Nothing
+                MyLevel.SegmentationControl = Nothing
             End If
         End Sub
 
@@ -207,7 +207,7 @@ Namespace BIAnalysis.Segmentation
             For Each MyLevel In mvarSegmentationLevels
                 ' Unlike Rectangle.Contains, this check includes the Bottom row. A point in the
                 ' vertical gap between levels returns -1.
-                If MyPoint >= MyLevel.Rectangle.Y AndAlso MyPoint <= MyLevel.Rectangle.Bottom Then
+                If MyPoint >= MyLevel.Bounds.Y AndAlso MyPoint <= MyLevel.Bounds.Bottom Then
                     Return mvarSegmentationLevels.IndexOf(MyLevel)
                 End If
             Next 'Level in Segmentation
@@ -228,7 +228,7 @@ Namespace BIAnalysis.Segmentation
             End If
 
             For Each MyLevel In mvarSegmentationLevels
-                myRect = MyLevel.Rectangle
+                myRect = MyLevel.Bounds
                 ' Rectangle.Contains excludes the Right and Bottom edges, so this overload can
                 ' miss a point the integer overload finds.
                 If myRect.Contains(MyPoint) Then

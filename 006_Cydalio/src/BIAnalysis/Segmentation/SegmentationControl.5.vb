@@ -31,10 +31,10 @@ Namespace BIAnalysis.Segmentation
 
             myGroup = New Cydalio.Solutions.ReportGroupType("Group 1")
 
-            myPanelType = New Cydalio.Solutions.ReportPanelType(Panel, Me, "PowerPanel 1", 5)
-            myGroup.Panels.Add(myPanelType)
+            myPanelType = New Cydalio.Solutions.ReportPanelType(Me.QueryType, Me, "PowerPanel 1", 5)
+            myGroup.ReportPanelTypes.Add(myPanelType)
 
-            mySheetType.Groups.Add(myGroup)
+            mySheetType.ReportGroupTypes.Add(myGroup)
 
             myResult.Add(mySheetType)
 
@@ -88,12 +88,12 @@ Namespace BIAnalysis.Segmentation
             Get
                 ' GetType Is compares exact types, so a subclass of SmartPanel also yields Nothing
                 ' here.
-                If Panel Is Nothing OrElse Not Panel.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
+                If Me.Parent Is Nothing OrElse Not Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Return Nothing
                 Else
                     ' Assumes the first child control of a SmartPanel is the SAContainer. CType
                     ' throws if that child is another type or the panel has no controls.
-                    Return CType(CType(Panel, SmartPanel).Controls(0), SAContainer)
+                    Return CType(CType(Me.Parent, SmartPanel).Controls(0), SAContainer)
                 End If
             End Get
         End Property
@@ -111,59 +111,21 @@ Namespace BIAnalysis.Segmentation
             End Set
         End Property
 
-        ''' <summary>
-        ''' With a navigator, its level count is clamped to the range 3 to 100. For example, 2
-        ''' levels gives 3 and 150 gives 100. Without a navigator, the stored field is returned
-        ''' unclamped.
-        ''' </summary>
-        Public ReadOnly Property MaxNodes() As Integer
-            Get
-                If DimensionHierarchyNavigator Is Nothing Then
-                    Return mvarMaxNodes
-                ElseIf DimensionHierarchyNavigator.LevelCount > 100 Then
-                    Return 100
-                ElseIf DimensionHierarchyNavigator.LevelCount < 3 Then
-                    Return 3
-                Else
-                    Return DimensionHierarchyNavigator.LevelCount
-                End If
-            End Get
-        End Property
-
-        ''' <summary>
-        ''' With a navigator, its member count is clamped to the range 100 to 100000. For example,
-        ''' 40 members gives 100 and 250000 gives 100000. Without a navigator, the stored field is
-        ''' returned.
-        ''' </summary>
-        Public ReadOnly Property MaxMembers() As Integer
-            Get
-                If DimensionHierarchyNavigator Is Nothing Then
-                    Return mvarMaxMembers
-                ElseIf DimensionHierarchyNavigator.MemberCount > 100000 Then
-                    Return 100000
-                ElseIf DimensionHierarchyNavigator.MemberCount < 100 Then
-                    Return 100
-                Else
-                    Return DimensionHierarchyNavigator.MemberCount
-                End If
-            End Get
-        End Property
-
         Public ReadOnly Property PanelID() As String
             Get
-                ' Falls back to this control's own ID when not hosted in a SmartPanel.
-                If Not Panel Is Nothing AndAlso Panel.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
-                    Return CType(Panel, SmartPanel).ID
+                ' Falls back to this control's own name when not hosted in a SmartPanel.
+                If Not Me.Parent Is Nothing AndAlso Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
+                    Return CType(Me.Parent, SmartPanel).PanelID
                 Else
-                    Return Me.ID
+                    Return Me.Name
                 End If
             End Get
         End Property
 
         Public ReadOnly Property PanelName() As String
             Get
-                If Not Panel Is Nothing AndAlso Panel.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
-                    Return CType(Panel, SmartPanel).Text
+                If Not Me.Parent Is Nothing AndAlso Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
+                    Return CType(Me.Parent, SmartPanel).Text
                 Else
                     Return "PowerPanels"
                 End If
@@ -180,16 +142,16 @@ Namespace BIAnalysis.Segmentation
 
                 ' Any panel that is not exactly a SmartPanel, or has no series, or whose first
                 ' series has no caption, falls through to the default text.
-                If Not Panel Is Nothing AndAlso Panel.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
-                    myPanel = CType(Panel, SmartPanel)
-                    bolHasSeries = myPanel.Series.Count > 0
-                    If bolHasSeries Then bolHasCaption = Not myPanel.Series.Item(0).Caption Is Nothing
+                If Not Me.Parent Is Nothing AndAlso Me.Parent.GetType Is GetType(Cydalio.Win.Controls.SmartPanel) Then
+                    myPanel = CType(Me.Parent, SmartPanel)
+                    bolHasSeries = myPanel.CPHeaders.Count > 0
+                    If bolHasSeries Then bolHasCaption = Not myPanel.CPHeaders.Item(0).Text Is Nothing
                 End If
 
                 If bolHasSeries AndAlso bolHasCaption Then
                     ' Assigning to the property name sets the return value: the first series'
                     ' caption.
-                    PanelCaption = CType(myPanel.Series.Item(0).Caption, String)
+                    PanelCaption = CType(myPanel.CPHeaders.Item(0).Text, String)
                 Else
                     Return "PowerPanels"
                 End If
@@ -201,10 +163,10 @@ Namespace BIAnalysis.Segmentation
             Dim MyLevel As SegmentationLevel
 
             ' Runs before the collection empties, while every level can still be handed to
-            ' RemoveSALevel.
+            ' RemoveSuperLevel.
             If mvarSegmentationLevels.Count > 0 Then
                 For Each MyLevel In mvarSegmentationLevels
-                    RemoveSALevel(MyLevel)
+                    RemoveSuperLevel(MyLevel)
                 Next
             End If
         End Sub

@@ -88,5 +88,134 @@ Partial Public MustInherit Class SegmentationControl
 
     End Sub
 
+' Moved out of the piece: members that nothing calls (their callers sit in pending .Other pieces), written against another design
+' of the class (names that exist nowhere in this program).
+    Private Sub AddHierarchyGroups(ByVal MyMenu As ToolStripMenuItem)
+
+        Dim MyDim As Dimension
+        Dim MyHier As Hierarchy
+        Dim pHSelector As ToolStripMenuItem
+        Dim iIcone As Integer
+        Dim MyHierGroup As HierarchyGroup
+        Dim pHGSelector As ToolStripMenuItem
+        Dim iIcone2 As Integer
+        Dim bEnabled As Boolean
+        Dim bEnabled2 As Boolean
+        Dim iY As Integer
+
+        If MyMenu Is Nothing = True Then Exit Sub
+        If MyMenu.Tag Is Nothing Then Exit Sub
+        ' Exact type match, so a subclass of Dimension in Tag is rejected too.
+        If (MyMenu.Tag.GetType Is GetType(Dimension)) = False Then Exit Sub
+
+        MyDim = CType(MyMenu.Tag, Dimension)
+
+        Try
+            bEnabled = ((MyDim.HierarchyGroups Is Nothing = False AndAlso MyDim.HierarchyGroups.Count > 0))
+
+            If bEnabled = True Then
+                For Each MyHierGroup In MyDim.HierarchyGroups
+
+                    pHGSelector = New ToolStripMenuItem(MyHierGroup.Name, AppDefaultImageList.Images(9))
+                    SetProperty2(pHGSelector, MyHierGroup)
+
+                    If MyHierGroup.Hierarchies.Count > 0 Then
+                        For Each MyHier In MyHierGroup.Hierarchies
+                            ' Find returning Nothing means the hierarchy has no registered
+                            ' descendant levels, and it is skipped.
+                            bEnabled2 = SADescendantHierarchies.Find(MyHier.Key) Is Nothing
+
+                            If bEnabled2 = False Then
+                                ' A hierarchy appears under a group only when its DisplayFolder
+                                ' equals the group name exactly, compared ordinally and
+                                ' case-sensitively.
+                                bEnabled2 = String.Equals(MyHier.DisplayFolder, MyHierGroup.Name)
+
+                                If bEnabled2 = True Then
+                                    iIcone2 = 57
+                                    ' HierarchyOrigin is shifted to a zero-based case. Origin 2
+                                    ' gives iY 1 and icon 55. Values outside 1 to 3 keep the
+                                    ' default 57.
+                                    iY = CInt(MyHier.HierarchyOrigin) - 1
+
+                                    Select Case iY
+
+                                        Case 0
+                                            iIcone2 = 57
+
+                                        Case 1
+                                            iIcone2 = 55
+
+                                        Case 2
+                                            iIcone2 = 56
+
+                                    End Select
+
+                                    pHSelector = New ToolStripMenuItem(MyHier.Name, AppDefaultImageList.Images(iIcone2))
+                                    ' The tooltip is set only when the description adds something
+                                    ' beyond the name.
+                                    bEnabled2 = (String.IsNullOrEmpty(MyHier.Description) = False AndAlso String.Equals(MyHier.Description, MyHier.Name) = False)
+                                    If bEnabled2 = True Then pHSelector.ToolTipText = MyHier.Description
+                                    SetProperty2(pHSelector, MyHier)
+                                    AddDescendantLevels(pHSelector, SADescendantHierarchies.Find(MyHier.Key))
+
+                                    ' A hierarchy that received no descendant levels is dropped.
+                                    bEnabled2 = (pHSelector.DropDownItems.Count > 0)
+                                    If bEnabled2 = True Then pHGSelector.DropDownItems.Add(pHSelector)
+                                End If
+                            End If
+
+                        Next MyHier
+                    End If
+
+                    ' A group is added only if at least one of its hierarchies survived.
+                    bEnabled2 = (pHGSelector.DropDownItems.Count > 0)
+                    If bEnabled2 = True Then MyMenu.DropDownItems.Add(pHGSelector)
+                Next MyHierGroup
+            End If
+
+            ' This pass runs even without groups and picks up only ungrouped hierarchies, so
+            ' grouped ones are not listed twice.
+            For Each MyHier In MyDim.Hierarchies
+                bEnabled2 = SADescendantHierarchies.Find(MyHier.Key) Is Nothing
+
+                If bEnabled2 = False Then
+                    bEnabled2 = MyHier.HierarchyGroup Is Nothing
+
+                    If bEnabled2 = True Then
+                        iIcone = 57
+                        iY = CInt(MyHier.HierarchyOrigin) - 1
+
+                        Select Case iY
+
+                            Case 0
+                                iIcone = 57
+
+                            Case 1
+                                iIcone = 55
+
+                            Case 2
+                                iIcone = 56
+
+                        End Select
+
+                        pHSelector = New ToolStripMenuItem(MyHier.Name, AppDefaultImageList.Images(iIcone))
+                        bEnabled2 = (String.IsNullOrEmpty(MyHier.Description) = False AndAlso String.Equals(MyHier.Description, MyHier.Name) = False)
+                        If bEnabled2 = True Then pHSelector.ToolTipText = MyHier.Description
+                        SetProperty2(pHSelector, MyHier)
+                        AddDescendantLevels(pHSelector, SADescendantHierarchies.Find(MyHier.Key))
+
+                        bEnabled2 = (pHSelector.DropDownItems.Count > 0)
+                        If bEnabled2 = True Then MyMenu.DropDownItems.Add(pHSelector)
+                    End If
+                End If
+
+            Next MyHier
+
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
 End Class
 End Namespace

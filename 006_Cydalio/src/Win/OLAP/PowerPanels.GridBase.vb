@@ -48,7 +48,7 @@ Namespace Win.OLAP
          mvarColorSchema = ColorSchemaEnum.Standard
          ' BeginInit and EndInit group the schema changes into one update.
          Me.BeginInit()
-         ApplyColorSchema(Me, Me)
+         GridCommon.SetColorSchema(Me, Me)
          Me.EndInit()
          ' The grid starts with no rows, columns or fixed headers. Derived grids build their own
          ' layout when they run their query.
@@ -96,10 +96,9 @@ Namespace Win.OLAP
             ' styling work.
             If changed Then
                mvarColorSchema = MyValue
-               ' The pivot style goes first so the colour schema is applied last and its colours
-               ' stay in effect.
-               ApplyPivotStyle(Me, Me)
-               ApplyColorSchema(Me, Me)
+               ' The grid's header and highlight styles are adjusted, then its empty area coloured.
+               GridCommon.AdjustColorSchema(Me, Me)
+               GridCommon.SetColorSchema(Me, Me)
             End If
          End Set
       End Property

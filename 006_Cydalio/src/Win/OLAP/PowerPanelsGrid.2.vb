@@ -30,10 +30,10 @@ Namespace Win.OLAP
             style = Nothing
 
             'FixedRowHeaderStyle
-            MyStyle = MyPivotTable.Styles("FixedRowHeaderStyle")
+            MyStyle = MyPivotTable.PivotStyles("FixedRowHeaderStyle")
             ' A missing entry, a Nothing value and an empty string all count as "not stored", so
             ' each of them gets the defaults.
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("FixedRowHeaderStyle")
                 ' The font is copied from the grid's font as it is at the time of this call, so a
@@ -53,12 +53,12 @@ Namespace Win.OLAP
                 ' The stored string is the only source for this style, so none of the default
                 ' settings above apply on this path.
                 style = MyBase.Styles.Add("FixedRowHeaderStyle")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'FixedRowHeaderStyleLine
-            MyStyle = MyPivotTable.Styles("FixedRowHeaderStyleLine")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("FixedRowHeaderStyleLine")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("FixedRowHeaderStyleLine")
                 style.Font = New Font(MyBase.Font, FontStyle.Regular)
@@ -74,12 +74,12 @@ Namespace Win.OLAP
                 style.Border.Width = 1
             Else
                 style = MyBase.Styles.Add("FixedRowHeaderStyleLine")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'FixedColumnHeaderStyle
-            MyStyle = MyPivotTable.Styles("FixedColumnHeaderStyle")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("FixedColumnHeaderStyle")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("FixedColumnHeaderStyle")
                 style.Font = New Font(MyBase.Font, FontStyle.Regular)
@@ -95,12 +95,12 @@ Namespace Win.OLAP
                 style.Border.Width = 1
             Else
                 style = MyBase.Styles.Add("FixedColumnHeaderStyle")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'FixedColumnHeaderStyleLine
-            MyStyle = MyPivotTable.Styles("FixedColumnHeaderStyleLine")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("FixedColumnHeaderStyleLine")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("FixedColumnHeaderStyleLine")
                 style.Font = New Font(MyBase.Font, FontStyle.Regular)
@@ -114,12 +114,12 @@ Namespace Win.OLAP
                 style.Border.Width = 1
             Else
                 style = MyBase.Styles.Add("FixedColumnHeaderStyleLine")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'DataStyle
-            MyStyle = MyPivotTable.Styles("DataStyle")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("DataStyle")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 ' DataStyle sets no WordWrap, unlike the header styles, and its defaults are not
                 ' written back to the pivot table.
@@ -134,12 +134,12 @@ Namespace Win.OLAP
                 style.Border.Width = 1
             Else
                 style = MyBase.Styles.Add("DataStyle")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentA
-            MyStyle = MyPivotTable.Styles("SegmentStyleA")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleA")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleA")
                 ' Segment defaults start as a copy of DataStyle, whichever branch produced it, and
@@ -153,17 +153,17 @@ Namespace Win.OLAP
                 ' The default is serialized and saved, so the next call takes the stored branch
                 ' and parses this same string back. After that, later changes to DataStyle or to
                 ' these defaults no longer reach this segment style.
-                MyPivotTable.Styles.Add("SegmentStyleA", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleA", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleA")
                 ' A stored segment string is parsed on its own and is not merged with DataStyle,
                 ' so it carries only what was saved in it.
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentB
-            MyStyle = MyPivotTable.Styles("SegmentStyleB")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleB")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleB")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -171,15 +171,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleB", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleB", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleB")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentC
-            MyStyle = MyPivotTable.Styles("SegmentStyleC")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleC")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleC")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -187,15 +187,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.White
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleC", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleC", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleC")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentD
-            MyStyle = MyPivotTable.Styles("SegmentStyleD")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleD")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleD")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -203,15 +203,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.White
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleD", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleD", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleD")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentE
-            MyStyle = MyPivotTable.Styles("SegmentStyleE")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleE")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleE")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -219,15 +219,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.White
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleE", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleE", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleE")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentF
-            MyStyle = MyPivotTable.Styles("SegmentStyleF")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleF")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleF")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -235,15 +235,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.White
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleF", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleF", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleF")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentG
-            MyStyle = MyPivotTable.Styles("SegmentStyleG")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleG")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleG")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -251,15 +251,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.White
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleG", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleG", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleG")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentH
-            MyStyle = MyPivotTable.Styles("SegmentStyleH")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleH")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleH")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -269,15 +269,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleH", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleH", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleH")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentI
-            MyStyle = MyPivotTable.Styles("SegmentStyleI")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleI")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleI")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -285,15 +285,15 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleI", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleI", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleI")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentJ
-            MyStyle = MyPivotTable.Styles("SegmentStyleJ")
-            B = MyStyle Is Nothing OrElse MyStyle.Style Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Style))
+            MyStyle = MyPivotTable.PivotStyles("SegmentStyleJ")
+            B = MyStyle Is Nothing OrElse MyStyle.Value Is Nothing OrElse String.IsNullOrEmpty(CStr(MyStyle.Value))
             If B Then
                 style = MyBase.Styles.Add("SegmentStyleJ")
                 style.MergeWith(MyBase.Styles("DataStyle"))
@@ -301,10 +301,10 @@ Namespace Win.OLAP
                 style.ForeColor = System.Drawing.Color.Black
                 style.Border.Color = SystemColors.ControlDark
                 style.Border.Style = BorderStyleEnum.Flat
-                MyPivotTable.Styles.Add("SegmentStyleJ", GetType(String), style.BuildString())
+                MyPivotTable.PivotStyles.SetProperty("SegmentStyleJ", GetType(String), style.BuildString())
             Else
                 style = MyBase.Styles.Add("SegmentStyleJ")
-                style.ParseString(CStr(MyStyle.Style))
+                style.ParseString(CStr(MyStyle.Value))
             End If
 
             'SegmentADisplay

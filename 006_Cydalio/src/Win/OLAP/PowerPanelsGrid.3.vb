@@ -24,7 +24,7 @@ Namespace Win.OLAP
         ''' Rebuilds the grid's named styles for the current table. It first drops every header,
         ''' data and segment style. Rank and trend tables, and pivot tables, then get their own
         ''' styling and return early. All other tables get five styles back, each taken from
-        ''' TablePropertyBag or from defaults that are saved on first use.
+        ''' the grid's pivot styles or from defaults that are saved on first use.
         ''' </summary>
         Protected Sub PrepareTableStyles()
             Dim segmentOption As PivotStyle
@@ -111,19 +111,19 @@ Namespace Win.OLAP
                 Styles.Remove("SegmentStyleJDisplay")
             End If
 
-            ' If MyGrid or CurrentTableObject is Nothing, the early exit is skipped and the table
+            ' If the grid's rank trend table or pivot table is Nothing, the early exit is skipped and the table
             ' falls through to the generic styles below.
-            Select Case CurrentState
-                Case PowerPanelsGridType.RankTable, PowerPanelsGridType.TrendTable
-                    rTable = CType(MyGrid, RankTrendTable)
+            Select Case Me.Type
+                Case PowerPanelsGridType.RankStatistics, PowerPanelsGridType.RankCurrent, PowerPanelsGridType.RankStability
+                    rTable = Me.RankTrendTable
                     If rTable IsNot Nothing Then
-                        PrepareRankTrendTableStyles(rTable)
+                        PrepareTableStyles(rTable)
                         Exit Sub
                     End If
-                Case PowerPanelsGridType.PivotTable
-                    pTable = CType(CurrentTableObject, PivotTable)
+                Case PowerPanelsGridType.PivotSegmentationDefault, PowerPanelsGridType.PivotSegmentationContribution, PowerPanelsGridType.PivotSegmentationMembers
+                    pTable = Me.PivotTable
                     If pTable IsNot Nothing Then
-                        PreparePivotTableStyles(pTable)
+                        PrepareTableStyles(pTable)
                         Exit Sub
                     End If
             End Select
@@ -134,7 +134,7 @@ Namespace Win.OLAP
             ' A saved entry counts as absent when it is missing, has a null Value, or holds an
             ' empty string. In that case the defaults are built and then stored with BuildString,
             ' so the next call takes the ParseString branch instead.
-            segmentOption = CType(TablePropertyBag("FixedRowHeaderStyle"), PivotStyle)
+            segmentOption = CType(Me.PivotStyles("FixedRowHeaderStyle"), PivotStyle)
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedRowHeaderStyle")
                 ' The font is copied from the grid's Font at the time of the call. Once saved, a
@@ -146,9 +146,9 @@ Namespace Win.OLAP
                 cell1.WordWrap = True
                 cell1.Border.Color = SystemColors.ControlDark
                 cell1.Border.Direction = BorderDirEnum.Horizontal
-                cell1.Border.Style = BorderStyleEnum.Flat
+                cell1.Border.Style = C1.Win.C1FlexGrid.BorderStyleEnum.Flat
                 cell1.Border.Width = 1
-                TablePropertyBag.Add("FixedRowHeaderStyle", GetType(String), cell1.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyle", GetType(String), cell1.BuildString())
             Else
                 cell1 = Styles.Add("FixedRowHeaderStyle")
                 ' A saved string overrides the defaults completely. Editing the defaults above
@@ -158,7 +158,7 @@ Namespace Win.OLAP
 
             ' The Line variants use a fixed light blue fill (234, 239, 247) and a blue border
             ' (152, 186, 230) instead of system colors, so they do not follow the Windows theme.
-            segmentOption = CType(TablePropertyBag("FixedRowHeaderStyleLine"), PivotStyle)
+            segmentOption = CType(Me.PivotStyles("FixedRowHeaderStyleLine"), PivotStyle)
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedRowHeaderStyleLine")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -168,15 +168,15 @@ Namespace Win.OLAP
                 cell1.WordWrap = True
                 cell1.Border.Color = Color.FromArgb(152, 186, 230)
                 cell1.Border.Direction = BorderDirEnum.Horizontal
-                cell1.Border.Style = BorderStyleEnum.Flat
+                cell1.Border.Style = C1.Win.C1FlexGrid.BorderStyleEnum.Flat
                 cell1.Border.Width = 1
-                TablePropertyBag.Add("FixedRowHeaderStyleLine", GetType(String), cell1.BuildString())
+                Me.PivotStyles.SetProperty("FixedRowHeaderStyleLine", GetType(String), cell1.BuildString())
             Else
                 cell1 = Styles.Add("FixedRowHeaderStyleLine")
                 cell1.ParseString(segmentOption.Value.ToString())
             End If
 
-            segmentOption = CType(TablePropertyBag("FixedColumnHeaderStyle"), PivotStyle)
+            segmentOption = CType(Me.PivotStyles("FixedColumnHeaderStyle"), PivotStyle)
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedColumnHeaderStyle")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -188,15 +188,15 @@ Namespace Win.OLAP
                 cell1.WordWrap = True
                 cell1.Border.Color = SystemColors.ControlDark
                 cell1.Border.Direction = BorderDirEnum.Horizontal
-                cell1.Border.Style = BorderStyleEnum.Flat
+                cell1.Border.Style = C1.Win.C1FlexGrid.BorderStyleEnum.Flat
                 cell1.Border.Width = 1
-                TablePropertyBag.Add("FixedColumnHeaderStyle", GetType(String), cell1.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyle", GetType(String), cell1.BuildString())
             Else
                 cell1 = Styles.Add("FixedColumnHeaderStyle")
                 cell1.ParseString(segmentOption.Value.ToString())
             End If
 
-            segmentOption = CType(TablePropertyBag("FixedColumnHeaderStyleLine"), PivotStyle)
+            segmentOption = CType(Me.PivotStyles("FixedColumnHeaderStyleLine"), PivotStyle)
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("FixedColumnHeaderStyleLine")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -206,9 +206,9 @@ Namespace Win.OLAP
                 cell1.WordWrap = True
                 cell1.Border.Color = Color.FromArgb(152, 186, 230)
                 cell1.Border.Direction = BorderDirEnum.Horizontal
-                cell1.Border.Style = BorderStyleEnum.Flat
+                cell1.Border.Style = C1.Win.C1FlexGrid.BorderStyleEnum.Flat
                 cell1.Border.Width = 1
-                TablePropertyBag.Add("FixedColumnHeaderStyleLine", GetType(String), cell1.BuildString())
+                Me.PivotStyles.SetProperty("FixedColumnHeaderStyleLine", GetType(String), cell1.BuildString())
             Else
                 cell1 = Styles.Add("FixedColumnHeaderStyleLine")
                 cell1.ParseString(segmentOption.Value.ToString())
@@ -216,7 +216,7 @@ Namespace Win.OLAP
 
             ' The data style uses the window background. Unlike the header styles, it does not set
             ' WordWrap, so the grid's own setting applies.
-            segmentOption = CType(TablePropertyBag("DataStyle"), PivotStyle)
+            segmentOption = CType(Me.PivotStyles("DataStyle"), PivotStyle)
             If segmentOption Is Nothing OrElse segmentOption.Value Is Nothing OrElse String.IsNullOrEmpty(segmentOption.Value.ToString()) Then
                 cell1 = Styles.Add("DataStyle")
                 cell1.Font = New Font(Me.Font, FontStyle.Regular)
@@ -227,9 +227,9 @@ Namespace Win.OLAP
                 cell1.TextAlign = TextAlignEnum.RightCenter
                 cell1.Border.Color = SystemColors.ControlLight
                 cell1.Border.Direction = BorderDirEnum.Horizontal
-                cell1.Border.Style = BorderStyleEnum.Flat
+                cell1.Border.Style = C1.Win.C1FlexGrid.BorderStyleEnum.Flat
                 cell1.Border.Width = 1
-                TablePropertyBag.Add("DataStyle", GetType(String), cell1.BuildString())
+                Me.PivotStyles.SetProperty("DataStyle", GetType(String), cell1.BuildString())
             Else
                 cell1 = Styles.Add("DataStyle")
                 cell1.ParseString(segmentOption.Value.ToString())

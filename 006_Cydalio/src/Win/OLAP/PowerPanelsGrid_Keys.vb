@@ -27,7 +27,7 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedColumnHeaderStyleLine"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedColumnHeaderStyleLine")
                 gridStyle = CType(Me.Styles("FixedColumnHeaderStyleLine"), CellStyle)
                 gridStyle.TextAlign = TextAlignEnum.CenterCenter
             End If
@@ -36,7 +36,7 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedColumnHeaderStyle"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedColumnHeaderStyle")
                 gridStyle = CType(Me.Styles("FixedColumnHeaderStyle"), CellStyle)
                 gridStyle.TextAlign = TextAlignEnum.CenterCenter
             End If
@@ -64,7 +64,7 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedColumnHeaderStyleLine"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedColumnHeaderStyleLine")
 
             End If
 
@@ -72,12 +72,12 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedColumnHeaderStyle"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedColumnHeaderStyle")
 
                 gridStyle = Nothing
                 ' The header gets centred only when the table defines this pivot style and its
                 ' back colour is not "#FFEFF7". Otherwise the alignment set above stays.
-                If Not tableStyle Is Nothing AndAlso "#FFEFF7" <> tableStyle.BackColor Then
+                If Not tableStyle Is Nothing AndAlso Not CStr(tableStyle.Value).Contains("#FFEFF7") Then
                     gridStyle = CType(Me.Styles("FixedColumnHeaderStyleLine"), CellStyle)
                     gridStyle.TextAlign = TextAlignEnum.CenterCenter
 
@@ -90,10 +90,10 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedColumnHeaderStyle"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedColumnHeaderStyle")
 
                 gridStyle = Nothing
-                If Not tableStyle Is Nothing AndAlso "#FFEFF7" <> tableStyle.BackColor Then
+                If Not tableStyle Is Nothing AndAlso Not CStr(tableStyle.Value).Contains("#FFEFF7") Then
                     gridStyle = CType(Me.Styles("FixedRowHeaderStyle"), CellStyle)
                     gridStyle.TextAlign = TextAlignEnum.CenterCenter
 
@@ -105,7 +105,7 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("FixedRowHeaderStyleLine"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("FixedRowHeaderStyleLine")
 
                 gridStyle = Nothing
                 If Not tableStyle Is Nothing Then
@@ -121,10 +121,10 @@ Namespace Win.OLAP
 
             If defineStyles Then
 
-                tableStyle = CType(MyTable("DataStyle"), PivotStyle)
+                tableStyle = MyTable.PivotStyles("DataStyle")
 
                 gridStyle = Nothing
-                If Not tableStyle Is Nothing AndAlso "#FFEFF7" <> tableStyle.BackColor Then
+                If Not tableStyle Is Nothing AndAlso Not CStr(tableStyle.Value).Contains("#FFEFF7") Then
                     gridStyle = CType(Me.Styles("DataStyle"), CellStyle)
                     ' The fixed data background applies only when the table's data style exists
                     ' and its back colour is not "#FFEFF7". Otherwise the current data colour is
