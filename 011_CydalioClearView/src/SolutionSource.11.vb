@@ -85,7 +85,7 @@ Partial Public Class SolutionSource
          'set SQL text
          dataSourceEditor.Initialize()
          dataSourceEditor.ShowDialog(Me)
-         If dataSourceEditor.Accepted Then
+         If dataSourceEditor.DialogOk Then
             query = dataSourceEditor.QueryText
             help = dataSourceEditor.QueryHelp
          End If

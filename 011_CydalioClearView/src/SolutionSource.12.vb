@@ -222,7 +222,7 @@ Partial Public Class SolutionSource
                             ' When AddItem returns Nothing, no node is added.
                             newFolder = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFolder), Nothing)
                             If newFolder IsNot Nothing Then
-                                vNode = New TreeNode(newFolder.Title)
+                                vNode = New TreeNode(newFolder.DisplayName)
                                 vNode.ImageIndex = 9
                                 vNode.SelectedImageIndex = 9
                                 ' The folder node gets a child so the tree draws an expand button

@@ -53,13 +53,13 @@ Partial Public Class SolutionSource
 
             Select Case DataObject.Type
                 Case "MSOLAP"
-                    Using DialogCube As New Cydalio.Win.Connection.DialogCubeConnection(DataObject, Solutions.ImageList, DirectCast(Page, UserPage))
+                    Using DialogCube As New Cydalio.Win.Connection.DialogCubeConnection(DataObject, Me.Caller.ImageList16, Me.ColorSchema)
                         DialogCube.ShowDialog(Me)
-                        If DialogCube.Success AndAlso DialogCube.ConnectionSource IsNot Nothing Then
+                        If DialogCube.DialogOk AndAlso DialogCube.DataSource IsNot Nothing Then
                             Success = True
                             ' From here on, DataObject is the edited copy returned by the dialog,
                             ' not the original tag object.
-                            DataObject = CType(DialogCube.ConnectionSource, DataSource)
+                            DataObject = CType(DialogCube.DataSource, DataSource)
                         End If
                     End Using
 
@@ -79,11 +79,11 @@ Partial Public Class SolutionSource
                         End If
                     End If
                 Case "MSSQL"
-                    Using DialogSQL As New Cydalio.Win.Connection.FormSQLConnection(DataObject, Solutions.ImageList, DirectCast(Page, UserPage))
+                    Using DialogSQL As New Cydalio.Win.Connection.FormSQLConnection(DataObject, Me.Caller.ImageList16, Me.ColorSchema)
                         DialogSQL.ShowDialog(Me)
-                        If DialogSQL.Success AndAlso DialogSQL.ConnectionSource IsNot Nothing Then
+                        If DialogSQL.DialogOk AndAlso DialogSQL.DataSource IsNot Nothing Then
                             Success = True
-                            DataObject = CType(DialogSQL.ConnectionSource, DataSource)
+                            DataObject = CType(DialogSQL.DataSource, DataSource)
                         End If
                     End Using
 
@@ -136,7 +136,7 @@ Partial Public Class SolutionSource
 
                 Using DialogSelect As New DialogSelectSolutionObject(Solutions.Explorer, Solutions.ImageList, MySolution)
                     DialogSelect.ShowDialog(Me)
-                    If DialogSelect.Success Then
+                    If DialogSelect.DialogOk Then
                         SelectedPanel = CType(DialogSelect.GetObject(), ReportPanelType)
                     End If
                 End Using

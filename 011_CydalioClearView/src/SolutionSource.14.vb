@@ -347,7 +347,7 @@ Partial Public Class SolutionSource
             PowerMDXDesigner.Initialise()
             PowerMDXDesigner.ShowDialog(Me)
 
-            If PowerMDXDesigner.IsApplied Then
+            If PowerMDXDesigner.DialogOk Then
                 ' The builder is read before the Finally block disposes the designer.
                 OlapSourceBuilder = CType(PowerMDXDesigner.ParserBuilder, Cydalio.OlapParser.ParserBuilder)
             End If

@@ -102,7 +102,7 @@ Partial Public Class SolutionSource
 
             ' The query is read before the editor is disposed; a cancelled editor leaves it
             ' empty.
-            If mdxEditor.Accepted Then
+            If mdxEditor.DialogOk Then
                 txtQuery = mdxEditor.MDXQuery
             End If
         End Using
@@ -183,7 +183,7 @@ Partial Public Class SolutionSource
             mdxEditor.Initialize()
             mdxEditor.ShowDialog(Me)
 
-            If mdxEditor.Accepted Then
+            If mdxEditor.DialogOk Then
                 txtQuery = mdxEditor.MDXQuery
             End If
         End Using

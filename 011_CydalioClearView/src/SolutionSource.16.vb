@@ -60,7 +60,7 @@ Partial Public Class SolutionSource
         Using editor As New PowerSQLEditor(panel, dataSource)
             editor.Initialize()
             editor.ShowDialog(Me)
-            If editor.Accepted Then
+            If editor.DialogOk Then
                 text = editor.SQLText
                 caption = editor.Caption
             End If
@@ -126,7 +126,7 @@ Partial Public Class SolutionSource
         Using f As New DialogDesignRankAnalysis(owner, dataSource)
             f.Initialize()
             f.ShowDialog(Me)
-            If f.Accepted Then
+            If f.DialogOk Then
                 data = CType(f.RSData, RSData)
             End If
         End Using

@@ -176,7 +176,7 @@ Partial Public Class SolutionSource
                         MyParentFolder = CType(MyParentNode.Tag, SolutionFolder)
                         ' Paths are compared case-insensitively. Both paths must be
                         ' non-Nothing, because this method has no Try.
-                        If String.Equals(MySolutionFolder.FolderPath.ToUpper, MyParentFolder.FolderPath.ToUpper) Then
+                        If String.Equals(MySolutionFolder.DisplayLocation.ToUpper, MyParentFolder.DisplayLocation.ToUpper) Then
                             sourceFound = True
                         End If
                     End If
