@@ -177,7 +177,7 @@ Partial Public Class DataOlapReport
                 dlgLastPeriods = New DialogSelectLag(Me.ColorSchema)
                 Try
                     dlgLastPeriods.ShowDialog(Me)
-                    If dlgLastPeriods.Accepted Then
+                    If dlgLastPeriods.DialogOk Then
                         isLastCVMember = True
                         Lag = dlgLastPeriods.Lag
                     End If

@@ -75,7 +75,7 @@ Partial Public Class DimOlapReport
                     ' The result is read before disposal, so it stays usable afterwards.
                     Try
                         DialogMeasureGroup.ShowDialog(Me)
-                        If DialogMeasureGroup.Accepted Then NewMeasureGroup = DialogMeasureGroup.MeasureGroup
+                        If DialogMeasureGroup.DialogOk Then NewMeasureGroup = DialogMeasureGroup.MeasureGroup
                     Finally
                         If DialogMeasureGroup IsNot Nothing Then DialogMeasureGroup.Dispose()
                     End Try
@@ -117,7 +117,7 @@ Partial Public Class DimOlapReport
                 Try
                     DialogCalculatedMember.CalculatedMember = Nothing
                     DialogCalculatedMember.ShowDialog(Me)
-                    If DialogCalculatedMember.Accepted Then OlapCalculatedMember = DialogCalculatedMember.CalculatedMember
+                    If DialogCalculatedMember.DialogOk Then OlapCalculatedMember = DialogCalculatedMember.CalculatedMember
                 Finally
                     If DialogCalculatedMember IsNot Nothing Then DialogCalculatedMember.Dispose()
                 End Try
@@ -168,7 +168,7 @@ Partial Public Class DimOlapReport
                 Try
                     DialogMeasureMember.CalculatedMember = Nothing
                     DialogMeasureMember.ShowDialog(Me)
-                    If DialogMeasureMember.Accepted Then MeasureCalculatedMember = DialogMeasureMember.CalculatedMember
+                    If DialogMeasureMember.DialogOk Then MeasureCalculatedMember = DialogMeasureMember.CalculatedMember
                 Finally
                     If DialogMeasureMember IsNot Nothing Then DialogMeasureMember.Dispose()
                 End Try
@@ -220,7 +220,7 @@ Partial Public Class DimOlapReport
 
                 Try
                     DialogNamedSetGroup.ShowDialog(Me)
-                    If DialogNamedSetGroup.Accepted Then OlapNamedSetGroup = DialogNamedSetGroup.NamedSetGroup
+                    If DialogNamedSetGroup.DialogOk Then OlapNamedSetGroup = DialogNamedSetGroup.NamedSetGroup
                 Finally
                     If DialogNamedSetGroup IsNot Nothing Then DialogNamedSetGroup.Dispose()
                 End Try

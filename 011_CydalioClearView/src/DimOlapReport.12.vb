@@ -52,7 +52,7 @@ Partial Public Class DimOlapReport
 
                     Call .ShowDialog(Me)
 
-                    If .Accepted Then
+                    If .DialogOk Then
                         ChangeMade = True
                     End If
 

@@ -56,7 +56,7 @@ Partial Public Class GraphSeriesStyleSource
 		Try
 			xdlg.LoadSeries()
 			xdlg.ShowDialog(Me)
-			If xdlg.Accepted Then
+			If xdlg.DialogOk Then
 				' The list is taken before the Finally block disposes the dialog.
 				xase = xdlg.SeriesList
 			End If

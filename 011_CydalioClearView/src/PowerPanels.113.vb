@@ -164,7 +164,7 @@ Partial Public Class PowerPanels
                 ' disposed.
                 Using SavePivotStyle As New DialogSavePivotStyle(Me)
                     SavePivotStyle.ShowDialog(Me)
-                    If SavePivotStyle.IsOK Then
+                    If SavePivotStyle.DialogOk Then
                         StyleName = SavePivotStyle.StyleName
                         MyOverwrite = SavePivotStyle.Overwrite
                         MyDescription = SavePivotStyle.Description
@@ -191,7 +191,7 @@ Partial Public Class PowerPanels
                 Using MyDialogLoadPivotStyle As New DialogLoadPivotStyle(Me)
                     MyDialogLoadPivotStyle.Initialise()
                     MyDialogLoadPivotStyle.ShowDialog(Me)
-                    If MyDialogLoadPivotStyle.IsOK Then
+                    If MyDialogLoadPivotStyle.DialogOk Then
                         MySolutionPivotStyle = MyDialogLoadPivotStyle.SelectedPivotStyle
                     End If
                 End Using

@@ -38,7 +38,7 @@ Partial Public Class PowerPanels
                     myClient = CType(myQuery.DataSource.DataSourceClient, DataSourceClient)
                     Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myDialog.ShowDialog(Me)
-                        If myDialog.Confirmed AndAlso myDialog.SelectedDataSource IsNot Nothing Then
+                        If myDialog.DialogOk AndAlso myDialog.SelectedDataSource IsNot Nothing Then
                             MyDataSource = CType(myDialog.SelectedDataSource, DataSource)
                         End If
                     End Using
@@ -57,7 +57,7 @@ Partial Public Class PowerPanels
                     myClient = CType(mySourceQuery.DataSource.DataSourceClient, DataSourceClient)
                     Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myConnection.ShowDialog(Me)
-                        If myConnection.Confirmed AndAlso myConnection.SelectedDataSource IsNot Nothing Then
+                        If myConnection.DialogOk AndAlso myConnection.SelectedDataSource IsNot Nothing Then
                             MyDataSource = CType(myConnection.SelectedDataSource, DataSource)
                         End If
                     End Using
@@ -168,7 +168,7 @@ Partial Public Class PowerPanels
             Using myDialog As New DialogLinkedParameters(Me)
                 myDialog.InitialiseControls(myPivotParameter)
                 myDialog.ShowDialog(Me)
-                If myDialog.Confirmed Then
+                If myDialog.DialogOk Then
                     myResult = CType(myDialog.SelectedParameters, LinkedParameters)
                 End If
             End Using

@@ -130,7 +130,7 @@ Partial Public Class PowerPanels
 		Try
 			ItemDrop.Initialize(Me.ImageList, Measures)
 			ItemDrop.Start(Me)
-			If ItemDrop.IsOK Then
+			If ItemDrop.DialogOk Then
 				Measure = CType(ItemDrop.GetResult(), PivotMeasure)
 			End If
 		Finally

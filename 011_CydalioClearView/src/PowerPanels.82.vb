@@ -77,7 +77,7 @@ Partial Public Class PowerPanels
                             ' Nothing means the dialog opens with no hierarchy preselected.
                             mvarDialogSelectDimHier.SelectedHierarchies = Nothing
                             mvarDialogSelectDimHier.ShowDialog(Me)
-                            If mvarDialogSelectDimHier.IsOK Then
+                            If mvarDialogSelectDimHier.DialogOk Then
                                 MyHierarchies = CType(mvarDialogSelectDimHier.SelectedHierarchies, Cydalio.Connectors.Olap.Hierarchies)
                             End If
                         Finally
@@ -106,7 +106,7 @@ Partial Public Class PowerPanels
                         mvarDialogSelectDimHier.SelectedHierarchies = Nothing
                     End If
                     mvarDialogSelectDimHier.ShowDialog(Me)
-                    If mvarDialogSelectDimHier.IsOK Then
+                    If mvarDialogSelectDimHier.DialogOk Then
                         MyHierarchies = CType(mvarDialogSelectDimHier.SelectedHierarchies, Cydalio.Connectors.Olap.Hierarchies)
                     End If
                 Finally

@@ -81,7 +81,7 @@ Partial Public Class PowerPanels
                     frmDialogSelectMeasure.ShowDialog(Me)
                     ' Cancelling leaves MyMeasure as Nothing, which ends the handler at the next
                     ' check.
-                    If frmDialogSelectMeasure.IsOK Then
+                    If frmDialogSelectMeasure.DialogOk Then
                         MyMeasure = frmDialogSelectMeasure.SelectedMeasure
                     End If
                 End Using

@@ -292,7 +292,7 @@ Partial Public Class PowerWindow
                 Using myDialog As New DialogRename(LocalizationResources, myOldName, Nothing)
                     myDialog.ShowDialog(Me)
 
-                    If myDialog.Accepted Then
+                    If myDialog.DialogOk Then
                         myNewName = myDialog.NewName
                     End If
                 End Using

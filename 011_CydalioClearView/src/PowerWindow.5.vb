@@ -52,7 +52,7 @@ Partial Public Class PowerWindow
 
             MyDialogSelectPivotMeasure.ShowDialog(Me)
 
-            If MyDialogSelectPivotMeasure.IsAccepted Then
+            If MyDialogSelectPivotMeasure.DialogOk Then
 
                 MyYearSeries = MyDialogSelectPivotMeasure.SelectedPivotMeasure
 

@@ -320,7 +320,7 @@ Partial Public Class PowerWindow
                     objDialogComments1.Comments = CType(MyData, PivotCellNote).Note
                     ' The dialog is modal and owned by the pivot table that raised the event.
                     objDialogComments1.ShowDialog(MySender)
-                    If objDialogComments1.IsAccepted Then
+                    If objDialogComments1.DialogOk Then
                         CType(MyData, PivotCellNote).Note = objDialogComments1.Comments
                     End If
                 End Using
@@ -334,7 +334,7 @@ Partial Public Class PowerWindow
                 Using objDialogComments2 As New DialogComments(objPowerPanel)
                     objDialogComments2.Comments = CType(MyData, PivotCellNote).Note
                     objDialogComments2.ShowDialog(MySender)
-                    If objDialogComments2.IsAccepted Then
+                    If objDialogComments2.DialogOk Then
                         CType(MyData, PivotCellNote).Note = objDialogComments2.Comments
                     End If
                 End Using

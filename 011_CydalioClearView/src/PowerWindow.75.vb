@@ -66,7 +66,7 @@ Partial Public Class PowerWindow
                         oDialog.SelectedHierarchies = Nothing
                         oDialog.ShowDialog(Me)
 
-                        If oDialog.Accepted Then
+                        If oDialog.DialogOk Then
                             oSlicers = CType(oDialog.Hierarchies, Cydalio.Connectors.Olap.Hierarchies)
                         End If
                     End Using
@@ -100,7 +100,7 @@ Partial Public Class PowerWindow
 
                     oDia.ShowDialog(Me)
 
-                    If oDia.Accepted Then
+                    If oDia.DialogOk Then
                         oHierarchies = CType(oDia.Hierarchies, Cydalio.Connectors.Olap.Hierarchies)
                     End If
                 End Using

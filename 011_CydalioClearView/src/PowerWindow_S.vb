@@ -27,7 +27,7 @@ Partial Class PowerWindow
                 Using _DialogSelectPivotMeasure As New DialogSelectPivotMeasure(Me.CurrentCube)
                     _DialogSelectPivotMeasure.Initialise(Me.MainImageList, PivotMeasures)
                     _DialogSelectPivotMeasure.ShowDialog(Me)
-                    If _DialogSelectPivotMeasure.OK Then
+                    If _DialogSelectPivotMeasure.DialogOk Then
                         SelectedPivotMeasure = CType(_DialogSelectPivotMeasure.SelectedPivotMeasure, Olap.Data.PivotMeasure)
                     End If
                 End Using

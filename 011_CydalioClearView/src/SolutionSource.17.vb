@@ -143,7 +143,7 @@ Partial Public Class SolutionSource
             MyEditor.InitMDX()
 
             MyEditor.ShowDialog(Me)
-            If MyEditor.IsOK Then
+            If MyEditor.DialogOk Then
                 MySQL = MyEditor.SQL
             End If
         Finally
@@ -215,7 +215,7 @@ Partial Public Class SolutionSource
         Try
             MyEditor.Init()
             MyEditor.ShowDialog(Me)
-            If MyEditor.IsOK Then
+            If MyEditor.DialogOk Then
                 MySQL = MyEditor.SQL
             End If
         Finally

@@ -210,7 +210,7 @@ Partial Public Class SolutionSource
         Using dlgOpen As New DialogOpenSolution(Me.Caller.Form)
             dlgOpen.ShowDialog()
 
-            If dlgOpen.IsAccepted Then
+            If dlgOpen.DialogOk Then
                 sSolutionPath = dlgOpen.Path
             End If
         End Using

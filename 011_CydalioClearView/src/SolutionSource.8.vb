@@ -54,7 +54,7 @@ Partial Public Class SolutionSource
 
             objfrm.ShowDialog(Me)
 
-            blnres = objfrm.Confirmed
+            blnres = objfrm.DialogOk
 
             If blnres = True Then
 

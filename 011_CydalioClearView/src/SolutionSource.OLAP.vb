@@ -103,7 +103,7 @@ Partial Public Class SolutionSource
             segmentation.Initialize()
             segmentation.ShowDialog(Me)
 
-            If segmentation.IsConfirmed Then
+            If segmentation.DialogOk Then
                 segmentationData = segmentation.SegmentationData
             End If
 
@@ -176,7 +176,7 @@ Partial Public Class SolutionSource
             Try
                 dataSourceConnection.ShowDialog(Me)
 
-                If dataSourceConnection.IsConfirmed AndAlso dataSourceConnection.DataSource IsNot Nothing Then
+                If dataSourceConnection.DialogOk AndAlso dataSourceConnection.DataSource IsNot Nothing Then
                     newDataSource = dataSourceConnection.DataSource
                     oneDataSourceConnected = True
                 End If
