@@ -24,4 +24,5 @@ Public Enum QueryTypeEnum
     PivotGraph3D = MDXGraph
     Segmentation = SegmentationQuery
     RankStabilityQuery = RankQuadrantQuery
+    MDX = MDXQuery
 End Enum
