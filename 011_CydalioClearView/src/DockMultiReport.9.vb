@@ -89,7 +89,7 @@ Partial Public Class DockMultiReport
                                             panel.Name = panelType.Name
                                         End If
 
-                                        newGroup.ReportPanels.Add(panelType)
+                                        newGroup.ReportPanelTypes.Add(panelType)
                                     Next
 
                                     newSheet.ReportGroupTypes.Add(newGroup)

@@ -120,8 +120,8 @@ Partial Public Class PowerDAXEditor
             ReportSheetType = New ReportSheetType("Sheet 1", mvarSolutionFile.Solution)
             ReportGroupType = New ReportGroupType("Group 1")
             ReportPanelType = New ReportPanelType(QueryTypeEnum.DAX, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
-            ReportGroupType.ReportPanels.Add(ReportPanelType)
-            ReportSheetType.ReportGroups.Add(ReportGroupType)
+            ReportGroupType.ReportPanelTypes.Add(ReportPanelType)
+            ReportSheetType.ReportGroupTypes.Add(ReportGroupType)
             ReportSheetTypes.Add(ReportSheetType)
             ' Every save adds a new one-sheet, one-group, one-panel set to the solution file, even
             ' when an earlier save already added one.
@@ -206,8 +206,8 @@ Partial Public Class PowerDAXEditor
                 ReportSheetType = New ReportSheetType("Sheet 1", mvarSolutionFile.Solution)
                 ReportGroupType = New ReportGroupType("Group 1")
                 ReportPanelType = New ReportPanelType(QueryTypeEnum.DAX, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
-                ReportGroupType.ReportPanels.Add(ReportPanelType)
-                ReportSheetType.ReportGroups.Add(ReportGroupType)
+                ReportGroupType.ReportPanelTypes.Add(ReportPanelType)
+                ReportSheetType.ReportGroupTypes.Add(ReportGroupType)
                 ReportSheetTypes.Add(ReportSheetType)
                 mvarSolutionFile.AddReportSheets(ReportSheetTypes, Nothing, String.Empty, False)
 

@@ -148,9 +148,9 @@ Partial Public Class PowerMDXEditor
             lReportGroupType = New ReportGroupType("Group 1")
 
             lReportPanelType = New ReportPanelType(QueryTypeEnum.Pivot, Me.OLAPReportDest, "Panel 1", QueryUsageMode.Standard)
-            lReportGroupType.ReportPanels.Add(lReportPanelType)
+            lReportGroupType.ReportPanelTypes.Add(lReportPanelType)
 
-            lReportSheetType.ReportGroups.Add(lReportGroupType)
+            lReportSheetType.ReportGroupTypes.Add(lReportGroupType)
 
             lReportSheetTypes.Add(lReportSheetType)
 

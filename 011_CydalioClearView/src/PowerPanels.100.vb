@@ -322,23 +322,23 @@ Partial Public Class PowerPanels
 
         '-- add report groups to sheet -- '
         If ReportGroupE.ReportPanelTypes.Count > 0 Then
-            ReportSheet.ReportGroups.Add(ReportGroupE)
+            ReportSheet.ReportGroupTypes.Add(ReportGroupE)
         End If
         ' Groups are added in the order Group 1, 2, 3, 4. A group is skipped when it has no
         ' panels, so its title never appears as an empty section.
         If ReportGroupF.ReportPanelTypes.Count > 0 Then
-            ReportSheet.ReportGroups.Add(ReportGroupF)
+            ReportSheet.ReportGroupTypes.Add(ReportGroupF)
         End If
         If ReportGroupD.ReportPanelTypes.Count > 0 Then
-            ReportSheet.ReportGroups.Add(ReportGroupD)
+            ReportSheet.ReportGroupTypes.Add(ReportGroupD)
         End If
         If ReportGroupG.ReportPanelTypes.Count > 0 Then
-            ReportSheet.ReportGroups.Add(ReportGroupG)
+            ReportSheet.ReportGroupTypes.Add(ReportGroupG)
         End If
 
         ' A sheet with no groups is not added, which leaves mReportSheets empty and skips the
         ' report below.
-        If ReportSheet.ReportGroups.Count > 0 Then
+        If ReportSheet.ReportGroupTypes.Count > 0 Then
             mReportSheets.Add(ReportSheet)
         End If
 

@@ -70,7 +70,7 @@ Partial Public Class PowerPanels
             Dim group As ReportGroupType = New ReportGroupType("Group 1")
             Dim panel_A As New ReportPanelType(QueryTypeEnum.Pivot, pane, "A Segment", QueryUsageMode.Normal)
             group.ReportPanelTypes.Add(panel_A)
-            ws_ABC_Segment.ReportGroups.Add(group)
+            ws_ABC_Segment.ReportGroupTypes.Add(group)
 
             Reports.Add(ws_ABC_Segment)
         End If
@@ -93,7 +93,7 @@ Partial Public Class PowerPanels
             Dim panel_A1 As New ReportPanelType(QueryTypeEnum.Pivot, paneA, "B Segment", QueryUsageMode.Normal)
 
             groupb.ReportPanelTypes.Add(panel_A1)
-            ws_A_Segment.ReportGroups.Add(groupb)
+            ws_A_Segment.ReportGroupTypes.Add(groupb)
             Reports.Add(ws_A_Segment)
         End If
 
@@ -113,7 +113,7 @@ Partial Public Class PowerPanels
             Dim groupc As ReportGroupType = New ReportGroupType("Group 1")
             Dim panel_A2 As New ReportPanelType(QueryTypeEnum.Pivot, paneB, "C Segment", QueryUsageMode.Normal)
             groupc.ReportPanelTypes.Add(panel_A2)
-            ws_B_Segment.ReportGroups.Add(groupc)
+            ws_B_Segment.ReportGroupTypes.Add(groupc)
             Reports.Add(ws_B_Segment)
         End If
 

@@ -74,7 +74,7 @@ Partial Public Class PowerPanels
             aPivotData.DataSource = mySolution
             ' Each panel is marked Optional.
             aReportPanel = New ReportPanelType(QueryTypeEnum.Olap, aPivotData, "A Segment", QueryUsageMode.Optional)
-            mainGroup.ReportPanels.Add(aReportPanel)
+            mainGroup.ReportPanelTypes.Add(aReportPanel)
         End If
 
         ' B segment
@@ -93,7 +93,7 @@ Partial Public Class PowerPanels
             bPivotData = New Cydalio.Olap.Data.PivotData(CType(mySolution.Cube, Cydalio.Connectors.Olap.Cube), mDX, False)
             bPivotData.DataSource = mySolution
             bReportPanel = New ReportPanelType(QueryTypeEnum.Olap, bPivotData, "B Segment", QueryUsageMode.Optional)
-            mainGroup.ReportPanels.Add(bReportPanel)
+            mainGroup.ReportPanelTypes.Add(bReportPanel)
         End If
 
         ' C segment
@@ -112,7 +112,7 @@ Partial Public Class PowerPanels
             cPivotData = New Cydalio.Olap.Data.PivotData(CType(mySolution.Cube, Cydalio.Connectors.Olap.Cube), mDX, False)
             cPivotData.DataSource = mySolution
             cReportPanel = New ReportPanelType(QueryTypeEnum.Olap, cPivotData, "C Segment", QueryUsageMode.Optional)
-            subGroupA.ReportPanels.Add(cReportPanel)
+            subGroupA.ReportPanelTypes.Add(cReportPanel)
         End If
 
         ' All segments
@@ -134,20 +134,20 @@ Partial Public Class PowerPanels
             allsegPivotData = New Cydalio.Olap.Data.PivotData(CType(mySolution.Cube, Cydalio.Connectors.Olap.Cube), mDX, False)
             allsegPivotData.DataSource = mySolution
             allsegReportPanel = New ReportPanelType(QueryTypeEnum.Olap, allsegPivotData, "All Segments", QueryUsageMode.Optional)
-            subGroupA.ReportPanels.Add(allsegReportPanel)
+            subGroupA.ReportPanelTypes.Add(allsegReportPanel)
         End If
 
         ' A group is added only if it holds at least one panel. Without this check, an empty group
         ' could appear on the sheet.
-        If mainGroup.ReportPanels.Count > 0 Then
-            reportSheet.ReportGroups.Add(mainGroup)
+        If mainGroup.ReportPanelTypes.Count > 0 Then
+            reportSheet.ReportGroupTypes.Add(mainGroup)
         End If
-        If subGroupA.ReportPanels.Count > 0 Then
-            reportSheet.ReportGroups.Add(subGroupA)
+        If subGroupA.ReportPanelTypes.Count > 0 Then
+            reportSheet.ReportGroupTypes.Add(subGroupA)
         End If
         ' A sheet is added only if it has at least one group. So an empty sheet list means there
         ' is nothing to show.
-        If reportSheet.ReportGroups.Count > 0 Then
+        If reportSheet.ReportGroupTypes.Count > 0 Then
             reportSheets.Add(reportSheet)
         End If
         If reportSheets.Count > 0 Then

@@ -141,9 +141,9 @@ Partial Public Class PowerSQLEditor
                 'Build the Panels.
                 lvarQueryPanel = New ReportPanelType((QueryTypeEnum.SQLQuery), Me.FindForm, "Panel 1", QueryUsageMode.Query)
 
-                lvarQueryGroup.ReportPanels.Add(lvarQueryPanel)
+                lvarQueryGroup.ReportPanelTypes.Add(lvarQueryPanel)
 
-                lvarQuerySheet.ReportGroups.Add(lvarQueryGroup)
+                lvarQuerySheet.ReportGroupTypes.Add(lvarQueryGroup)
 
                 lvarQuerySheets.Add(lvarQuerySheet)
 

@@ -175,8 +175,8 @@ Partial Public Class PowerWindow
             ' panel. Every segment below repeats this same layout.
             RenderGroupA = New Cydalio.Solutions.ReportGroupType("Group 1")
             RenderPanelA = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataA, "A Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-            RenderGroupA.ReportPanels.Add(RenderPanelA)
-            rsA.ReportGroups.Add(RenderGroupA)
+            RenderGroupA.ReportPanelTypes.Add(RenderPanelA)
+            rsA.ReportGroupTypes.Add(RenderGroupA)
 
             ' Sheets are added in letter order, A to J, and that is the order they take in the
             ' collection.
@@ -193,8 +193,8 @@ Partial Public Class PowerWindow
             rsB = New Cydalio.Solutions.ReportSheetType("B Segment", m_DataSource.Items.Count)
             RenderGroupB = New Cydalio.Solutions.ReportGroupType("Group 1")
             RenderPanelB = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataB, "B Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-            RenderGroupB.ReportPanels.Add(RenderPanelB)
-            rsB.ReportGroups.Add(RenderGroupB)
+            RenderGroupB.ReportPanelTypes.Add(RenderPanelB)
+            rsB.ReportGroupTypes.Add(RenderGroupB)
 
             dsReportTypes.Add(rsB)
         End If
@@ -209,8 +209,8 @@ Partial Public Class PowerWindow
             rsC = New Cydalio.Solutions.ReportSheetType("C Segment", m_DataSource.Items.Count)
             RenderGroupC = New Cydalio.Solutions.ReportGroupType("Group 1")
             RenderPanelC = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataC, "C Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-            RenderGroupC.ReportPanels.Add(RenderPanelC)
-            rsC.ReportGroups.Add(RenderGroupC)
+            RenderGroupC.ReportPanelTypes.Add(RenderPanelC)
+            rsC.ReportGroupTypes.Add(RenderGroupC)
 
             dsReportTypes.Add(rsC)
         End If
@@ -226,8 +226,8 @@ Partial Public Class PowerWindow
                 rsD = New Cydalio.Solutions.ReportSheetType("D Segment", m_DataSource.Items.Count)
                 RenderGroupD = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelD = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataD, "D Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupD.ReportPanels.Add(RenderPanelD)
-                rsD.ReportGroups.Add(RenderGroupD)
+                RenderGroupD.ReportPanelTypes.Add(RenderPanelD)
+                rsD.ReportGroupTypes.Add(RenderGroupD)
 
                 dsReportTypes.Add(rsD)
             End If
@@ -244,8 +244,8 @@ Partial Public Class PowerWindow
                 rsE = New Cydalio.Solutions.ReportSheetType("E Segment", m_DataSource.Items.Count)
                 RenderGroupE = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelE = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataE, "E Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupE.ReportPanels.Add(RenderPanelE)
-                rsE.ReportGroups.Add(RenderGroupE)
+                RenderGroupE.ReportPanelTypes.Add(RenderPanelE)
+                rsE.ReportGroupTypes.Add(RenderGroupE)
 
                 dsReportTypes.Add(rsE)
             End If
@@ -262,8 +262,8 @@ Partial Public Class PowerWindow
                 rsF = New Cydalio.Solutions.ReportSheetType("F Segment", m_DataSource.Items.Count)
                 RenderGroupF = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelF = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataF, "F Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupF.ReportPanels.Add(RenderPanelF)
-                rsF.ReportGroups.Add(RenderGroupF)
+                RenderGroupF.ReportPanelTypes.Add(RenderPanelF)
+                rsF.ReportGroupTypes.Add(RenderGroupF)
 
                 dsReportTypes.Add(rsF)
             End If
@@ -280,8 +280,8 @@ Partial Public Class PowerWindow
                 rsG = New Cydalio.Solutions.ReportSheetType("G Segment", m_DataSource.Items.Count)
                 RenderGroupG = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelG = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataG, "G Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupG.ReportPanels.Add(RenderPanelG)
-                rsG.ReportGroups.Add(RenderGroupG)
+                RenderGroupG.ReportPanelTypes.Add(RenderPanelG)
+                rsG.ReportGroupTypes.Add(RenderGroupG)
 
                 dsReportTypes.Add(rsG)
             End If
@@ -298,8 +298,8 @@ Partial Public Class PowerWindow
                 rsH = New Cydalio.Solutions.ReportSheetType("H Segment", m_DataSource.Items.Count)
                 RenderGroupH = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelH = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataH, "H Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupH.ReportPanels.Add(RenderPanelH)
-                rsH.ReportGroups.Add(RenderGroupH)
+                RenderGroupH.ReportPanelTypes.Add(RenderPanelH)
+                rsH.ReportGroupTypes.Add(RenderGroupH)
 
                 dsReportTypes.Add(rsH)
             End If
@@ -316,8 +316,8 @@ Partial Public Class PowerWindow
                 rsI = New Cydalio.Solutions.ReportSheetType("I Segment", m_DataSource.Items.Count)
                 RenderGroupI = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelI = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataI, "I Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupI.ReportPanels.Add(RenderPanelI)
-                rsI.ReportGroups.Add(RenderGroupI)
+                RenderGroupI.ReportPanelTypes.Add(RenderPanelI)
+                rsI.ReportGroupTypes.Add(RenderGroupI)
 
                 dsReportTypes.Add(rsI)
             End If
@@ -334,8 +334,8 @@ Partial Public Class PowerWindow
                 rsJ = New Cydalio.Solutions.ReportSheetType("J Segment", m_DataSource.Items.Count)
                 RenderGroupJ = New Cydalio.Solutions.ReportGroupType("Group 1")
                 RenderPanelJ = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.PivotChart2D, PivotDataJ, "J Segment", Cydalio.Solutions.QueryUsageMode.Normal)
-                RenderGroupJ.ReportPanels.Add(RenderPanelJ)
-                rsJ.ReportGroups.Add(RenderGroupJ)
+                RenderGroupJ.ReportPanelTypes.Add(RenderPanelJ)
+                rsJ.ReportGroupTypes.Add(RenderGroupJ)
 
                 dsReportTypes.Add(rsJ)
             End If
