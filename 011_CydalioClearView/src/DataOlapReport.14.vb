@@ -255,12 +255,12 @@ Partial Public Class DataOlapReport
                                     If filterMembers Is Nothing Then Exit Select
                                     If filterMembers.Count <= 0 Then Exit Select
                                     For Each memberResultObject In filterMembers
-                                        If memberResultObject.OlapObject Is Nothing Then Continue For
-                                        If Not memberResultObject.OlapObject.GetType() Is GetType(Member) Then Continue For
+                                        If memberResultObject.ServerObject Is Nothing Then Continue For
+                                        If Not memberResultObject.ServerObject.GetType() Is GetType(Member) Then Continue For
                                         memberResultItem = New ListViewItem
                                         memberResultItem.ImageIndex = 82
-                                        memberResultItem.Text = CType(memberResultObject.OlapObject, Member).Caption
-                                        memberResultItem.Tag = memberResultObject.OlapObject
+                                        memberResultItem.Text = CType(memberResultObject.ServerObject, Member).Caption
+                                        memberResultItem.Tag = memberResultObject.ServerObject
                                         memberResultItem.Checked = True
                                         Me.Items.Add(memberResultItem)
                                     Next

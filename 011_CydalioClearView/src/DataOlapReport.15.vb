@@ -27,14 +27,14 @@ Partial Public Class DataOlapReport
 	Friend Sub AddParserObject(ByVal MyParserObject As ParserObject)
 		' A missing object or value adds no item and raises no error.
 		If MyParserObject Is Nothing Then Return
-		If MyParserObject.Value Is Nothing Then Return
+		If MyParserObject.ServerObject Is Nothing Then Return
 
 		' Matching is on the exact runtime type, so a subclass of any of these types matches
 		' no case and nothing is added. Values of any other type are also silently ignored.
 		Select Case True
-			Case MyParserObject.Value.GetType Is GetType(Hierarchy)
+			Case MyParserObject.ServerObject.GetType Is GetType(Hierarchy)
 				Dim vll As New ListViewItem()
-				Dim h As Hierarchy = CType(MyParserObject.Value, Hierarchy)
+				Dim h As Hierarchy = CType(MyParserObject.ServerObject, Hierarchy)
 				' Hierarchy items carry a CVMember wrapping the hierarchy in Tag, unlike every
 				' other case, which stores the parsed value itself. Code reading Tag must
 				' expect this.
@@ -50,84 +50,84 @@ Partial Public Class DataOlapReport
 					Case Else
 						vll.ImageIndex = 58
 				End Select
-				vll.Text = CType(MyParserObject.Value, Hierarchy).Caption
+				vll.Text = CType(MyParserObject.ServerObject, Hierarchy).Caption
 				vll.Tag = c
 				' Every entry starts checked, whatever its type.
 				vll.Checked = True
 				Items.Add(vll)
 
-			Case MyParserObject.Value.GetType Is GetType(Level)
+			Case MyParserObject.ServerObject.GetType Is GetType(Level)
 				Dim l1 As New ListViewItem()
 				' The level icon depends on the level type, not on a fixed index.
-				l1.ImageIndex = GetLevelImageIndex(CType(MyParserObject.Value, Level).LevelType)
-				l1.Text = CType(MyParserObject.Value, Level).Caption
-				l1.Tag = CType(MyParserObject.Value, Level)
+				l1.ImageIndex = GetLevelImageIndex(CType(MyParserObject.ServerObject, Level).LevelType)
+				l1.Text = CType(MyParserObject.ServerObject, Level).Caption
+				l1.Tag = CType(MyParserObject.ServerObject, Level)
 				l1.Checked = True
 				Items.Add(l1)
 
-			Case MyParserObject.Value.GetType Is GetType(Member)
+			Case MyParserObject.ServerObject.GetType Is GetType(Member)
 				Dim mp As New ListViewItem()
 				mp.ImageIndex = 82
-				mp.Text = CType(MyParserObject.Value, Member).Caption
-				mp.Tag = MyParserObject.Value
+				mp.Text = CType(MyParserObject.ServerObject, Member).Caption
+				mp.Tag = MyParserObject.ServerObject
 				mp.Checked = True
 				Items.Add(mp)
 
-			Case MyParserObject.Value.GetType Is GetType(Connectors.Olap.Measure)
+			Case MyParserObject.ServerObject.GetType Is GetType(Connectors.Olap.Measure)
 				Dim msr As New ListViewItem()
 				msr.ImageIndex = 77
-				msr.Text = CType(MyParserObject.Value, Connectors.Olap.Measure).Caption
-				msr.Tag = MyParserObject.Value
+				msr.Text = CType(MyParserObject.ServerObject, Connectors.Olap.Measure).Caption
+				msr.Tag = MyParserObject.ServerObject
 				msr.Checked = True
 				Items.Add(msr)
 
-			Case MyParserObject.Value.GetType Is GetType(CVMember)
+			Case MyParserObject.ServerObject.GetType Is GetType(CVMember)
 				Dim vl As New ListViewItem()
 				vl.ImageIndex = 84
-				vl.Text = CType(MyParserObject.Value, CVMember).Caption
-				vl.Tag = MyParserObject.Value
+				vl.Text = CType(MyParserObject.ServerObject, CVMember).Caption
+				vl.Tag = MyParserObject.ServerObject
 				vl.Checked = True
 				Items.Add(vl)
 
-			Case MyParserObject.Value.GetType Is GetType(CVRangeMember)
+			Case MyParserObject.ServerObject.GetType Is GetType(CVRangeMember)
 				Dim rng As New ListViewItem()
 				rng.ImageIndex = 89
-				rng.Text = CType(MyParserObject.Value, CVRangeMember).Caption
-				rng.Tag = MyParserObject.Value
+				rng.Text = CType(MyParserObject.ServerObject, CVRangeMember).Caption
+				rng.Tag = MyParserObject.ServerObject
 				rng.Checked = True
 				Items.Add(rng)
 
-			Case MyParserObject.Value.GetType Is GetType(CVTimeMember)
+			Case MyParserObject.ServerObject.GetType Is GetType(CVTimeMember)
 				Dim cvtm As New ListViewItem()
 				' Time members share their icon with CVMember and calculated members, so only
 				' Tag tells them apart.
 				cvtm.ImageIndex = 84
-				cvtm.Text = CType(MyParserObject.Value, CVTimeMember).Caption
-				cvtm.Tag = MyParserObject.Value
+				cvtm.Text = CType(MyParserObject.ServerObject, CVTimeMember).Caption
+				cvtm.Tag = MyParserObject.ServerObject
 				cvtm.Checked = True
 				Items.Add(cvtm)
 
-			Case MyParserObject.Value.GetType Is GetType(CalculatedMember)
+			Case MyParserObject.ServerObject.GetType Is GetType(CalculatedMember)
 				Dim clcm As New ListViewItem()
 				clcm.ImageIndex = 84
-				clcm.Text = CType(MyParserObject.Value, CalculatedMember).Caption
-				clcm.Tag = MyParserObject.Value
+				clcm.Text = CType(MyParserObject.ServerObject, CalculatedMember).Caption
+				clcm.Tag = MyParserObject.ServerObject
 				clcm.Checked = True
 				Items.Add(clcm)
 
-			Case MyParserObject.Value.GetType Is GetType(CalculatedSet)
+			Case MyParserObject.ServerObject.GetType Is GetType(CalculatedSet)
 				Dim msrp As New ListViewItem()
 				msrp.ImageIndex = 90
-				msrp.Text = CType(MyParserObject.Value, CalculatedSet).Caption
-				msrp.Tag = MyParserObject.Value
+				msrp.Text = CType(MyParserObject.ServerObject, CalculatedSet).Caption
+				msrp.Tag = MyParserObject.ServerObject
 				msrp.Checked = True
 				Items.Add(msrp)
 
-			Case MyParserObject.Value.GetType Is GetType(KPIMember)
+			Case MyParserObject.ServerObject.GetType Is GetType(KPIMember)
 				Dim kpi As New ListViewItem()
 				kpi.ImageIndex = 59
-				kpi.Text = CType(MyParserObject.Value, KPIMember).Caption
-				kpi.Tag = MyParserObject.Value
+				kpi.Text = CType(MyParserObject.ServerObject, KPIMember).Caption
+				kpi.Tag = MyParserObject.ServerObject
 				kpi.Checked = True
 				Items.Add(kpi)
 		End Select

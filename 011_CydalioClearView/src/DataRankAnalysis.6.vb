@@ -52,14 +52,14 @@ Partial Public Class DataRankAnalysis
     If MyParserObject Is Nothing Then
       Exit Sub
     End If
-    If MyParserObject.OlapObject Is Nothing Then
+    If MyParserObject.ServerObject Is Nothing Then
       Exit Sub
     End If
     Dim ItemCount As Integer = Me.Items.Count
     Select Case True
-      Case MyParserObject.OlapObject.GetType Is GetType(Hierarchy)
+      Case MyParserObject.ServerObject.GetType Is GetType(Hierarchy)
         Dim HierarchyItem As New ListViewItem
-        MyHierarchy = CType(MyParserObject.OlapObject, Hierarchy)
+        MyHierarchy = CType(MyParserObject.ServerObject, Hierarchy)
         ' Unlike the other kinds, a hierarchy item's Tag is a new CVMember built from the
         ' hierarchy, not the hierarchy itself. Code that reads Tag must expect this.
         Dim MemberSet As New CVMember(MyHierarchy)
@@ -73,67 +73,67 @@ Partial Public Class DataRankAnalysis
           Case Else
             HierarchyItem.ImageIndex = 58
         End Select
-        HierarchyItem.Text = CType(MyParserObject.OlapObject, Hierarchy).Caption
+        HierarchyItem.Text = CType(MyParserObject.ServerObject, Hierarchy).Caption
         HierarchyItem.Tag = MemberSet
         HierarchyItem.Checked = True
         Me.Items.Add(HierarchyItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(Level)
+      Case MyParserObject.ServerObject.GetType Is GetType(Level)
         Dim LevelItem As New ListViewItem
         ' The image index is the level number itself, so a level numbered 3 shows image 3.
-        LevelItem.ImageIndex = CInt(CType(MyParserObject.OlapObject, Level).LevelNumber)
-        LevelItem.Text = CType(MyParserObject.OlapObject, Level).Caption
-        LevelItem.Tag = CType(MyParserObject.OlapObject, Level)
+        LevelItem.ImageIndex = CInt(CType(MyParserObject.ServerObject, Level).LevelNumber)
+        LevelItem.Text = CType(MyParserObject.ServerObject, Level).Caption
+        LevelItem.Tag = CType(MyParserObject.ServerObject, Level)
         LevelItem.Checked = True
         Me.Items.Add(LevelItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(Member)
+      Case MyParserObject.ServerObject.GetType Is GetType(Member)
         Dim MemberItem As New ListViewItem
         MemberItem.ImageIndex = 82
-        MemberItem.Text = CType(MyParserObject.OlapObject, Member).Caption
-        MemberItem.Tag = MyParserObject.OlapObject
+        MemberItem.Text = CType(MyParserObject.ServerObject, Member).Caption
+        MemberItem.Tag = MyParserObject.ServerObject
         MemberItem.Checked = True
         Me.Items.Add(MemberItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(Measure)
+      Case MyParserObject.ServerObject.GetType Is GetType(Measure)
         Dim MeasureItem As New ListViewItem
         MeasureItem.ImageIndex = 77
-        MeasureItem.Text = CType(MyParserObject.OlapObject, Measure).Caption
-        MeasureItem.Tag = MyParserObject.OlapObject
+        MeasureItem.Text = CType(MyParserObject.ServerObject, Measure).Caption
+        MeasureItem.Tag = MyParserObject.ServerObject
         MeasureItem.Checked = True
         Me.Items.Add(MeasureItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(CVMember)
+      Case MyParserObject.ServerObject.GetType Is GetType(CVMember)
         Dim CVMemberItem As New ListViewItem
         CVMemberItem.ImageIndex = 84
-        CVMemberItem.Text = CType(MyParserObject.OlapObject, CVMember).Caption
-        CVMemberItem.Tag = MyParserObject.OlapObject
+        CVMemberItem.Text = CType(MyParserObject.ServerObject, CVMember).Caption
+        CVMemberItem.Tag = MyParserObject.ServerObject
         CVMemberItem.Checked = True
         Me.Items.Add(CVMemberItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(CVRangeMember)
+      Case MyParserObject.ServerObject.GetType Is GetType(CVRangeMember)
         Dim CVRangeMemberItem As New ListViewItem
         CVRangeMemberItem.ImageIndex = 89
-        CVRangeMemberItem.Text = CType(MyParserObject.OlapObject, CVRangeMember).Caption
-        CVRangeMemberItem.Tag = MyParserObject.OlapObject
+        CVRangeMemberItem.Text = CType(MyParserObject.ServerObject, CVRangeMember).Caption
+        CVRangeMemberItem.Tag = MyParserObject.ServerObject
         CVRangeMemberItem.Checked = True
         Me.Items.Add(CVRangeMemberItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(CVTimeMember)
+      Case MyParserObject.ServerObject.GetType Is GetType(CVTimeMember)
         Dim CVTimeMemberItem As New ListViewItem
         ' Time members share image 84 with CVMember and calculated members.
         CVTimeMemberItem.ImageIndex = 84
-        CVTimeMemberItem.Text = CType(MyParserObject.OlapObject, CVTimeMember).Caption
-        CVTimeMemberItem.Tag = MyParserObject.OlapObject
+        CVTimeMemberItem.Text = CType(MyParserObject.ServerObject, CVTimeMember).Caption
+        CVTimeMemberItem.Tag = MyParserObject.ServerObject
         CVTimeMemberItem.Checked = True
         Me.Items.Add(CVTimeMemberItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(CalculatedMember)
+      Case MyParserObject.ServerObject.GetType Is GetType(CalculatedMember)
         Dim CalculatedMemberItem As New ListViewItem
         CalculatedMemberItem.ImageIndex = 84
         ' Calculated members and sets show their Name, while every other kind shows its Caption.
-        CalculatedMemberItem.Text = CType(MyParserObject.OlapObject, CalculatedMember).Name
-        CalculatedMemberItem.Tag = MyParserObject.OlapObject
+        CalculatedMemberItem.Text = CType(MyParserObject.ServerObject, CalculatedMember).Name
+        CalculatedMemberItem.Tag = MyParserObject.ServerObject
         CalculatedMemberItem.Checked = True
         Me.Items.Add(CalculatedMemberItem)
-      Case MyParserObject.OlapObject.GetType Is GetType(CalculatedSet)
+      Case MyParserObject.ServerObject.GetType Is GetType(CalculatedSet)
         Dim CalculatedSetItem As New ListViewItem
         CalculatedSetItem.ImageIndex = 90
-        CalculatedSetItem.Text = CType(MyParserObject.OlapObject, CalculatedSet).Name
-        CalculatedSetItem.Tag = MyParserObject.OlapObject
+        CalculatedSetItem.Text = CType(MyParserObject.ServerObject, CalculatedSet).Name
+        CalculatedSetItem.Tag = MyParserObject.ServerObject
         CalculatedSetItem.Checked = True
         Me.Items.Add(CalculatedSetItem)
     End Select

@@ -127,10 +127,10 @@ Partial Public Class DialogDesignRankAnalysis
 
                         ' Entries without a Value are skipped, so a grid can hold fewer items than
                         ' its source list.
-                        Dim Flag As Boolean = (ItemDefinition.Value Is Nothing)
+                        Dim Flag As Boolean = (ItemDefinition.ServerObject Is Nothing)
 
                         If Not Flag Then
-                            GridInstances.AddItem(ItemDefinition.Value)
+                            GridInstances.AddItem(ItemDefinition.ServerObject)
                         End If
 
                     Next
@@ -140,10 +140,10 @@ Partial Public Class DialogDesignRankAnalysis
                 If mvarRSData.ListOfDefinitions.Count > 0 Then
                     For Each ItemDefinition As ParserObject In mvarRSData.ListOfDefinitions
 
-                        Dim Flag As Boolean = (ItemDefinition.Value Is Nothing)
+                        Dim Flag As Boolean = (ItemDefinition.ServerObject Is Nothing)
 
                         If Not Flag Then
-                            GridDefinitions.AddItem(ItemDefinition.Value)
+                            GridDefinitions.AddItem(ItemDefinition.ServerObject)
                         End If
 
                     Next
@@ -153,10 +153,10 @@ Partial Public Class DialogDesignRankAnalysis
                 If mvarRSData.ListOfScores.Count > 0 Then
                     For Each ItemDefinition As ParserObject In mvarRSData.ListOfScores
 
-                        Dim Flag As Boolean = (ItemDefinition.Value Is Nothing)
+                        Dim Flag As Boolean = (ItemDefinition.ServerObject Is Nothing)
 
                         If Not Flag Then
-                            GridScores.AddItem(ItemDefinition.Value)
+                            GridScores.AddItem(ItemDefinition.ServerObject)
                         End If
 
                     Next
@@ -166,10 +166,10 @@ Partial Public Class DialogDesignRankAnalysis
                 If mvarRSData.ListOfWeights.Count > 0 Then
                     For Each ItemDefinition As ParserObject In mvarRSData.ListOfWeights
 
-                        Dim Flag As Boolean = (ItemDefinition.Value Is Nothing)
+                        Dim Flag As Boolean = (ItemDefinition.ServerObject Is Nothing)
 
                         If Not Flag Then
-                            GridWeights.AddItem(ItemDefinition.Value)
+                            GridWeights.AddItem(ItemDefinition.ServerObject)
                         End If
 
                     Next
@@ -179,10 +179,10 @@ Partial Public Class DialogDesignRankAnalysis
                 If mvarRSData.ListOfFilters.Count > 0 Then
                     For Each ItemDefinition As ParserObject In mvarRSData.ListOfFilters
 
-                        Dim Flag As Boolean = (ItemDefinition.Value Is Nothing)
+                        Dim Flag As Boolean = (ItemDefinition.ServerObject Is Nothing)
 
                         If Not Flag Then
-                            GridFilters.AddItem(ItemDefinition.Value)
+                            GridFilters.AddItem(ItemDefinition.ServerObject)
                         End If
 
                     Next

@@ -65,7 +65,7 @@ Partial Public Class DimOlapReport
 
                 SelectedHierarchy = CType(ContextMenu.Tag, Hierarchy)
 
-                If SelectedHierarchy.IsMeasures Then
+                If SelectedHierarchy.IsMeasureHierarchy Then
 
                     NewMeasureGroup = Nothing
 
@@ -91,7 +91,7 @@ Partial Public Class DimOlapReport
 
                         SelectedHierarchy = CType(SelectedNode.Tag, Hierarchy)
 
-                        If SelectedHierarchy.IsMeasures Then
+                        If SelectedHierarchy.IsMeasureHierarchy Then
 
                             MeasureGroupItem = New TreeNode(NewMeasureGroup.Name, 79, 79)
                             MeasureGroupItem.Tag = NewMeasureGroup

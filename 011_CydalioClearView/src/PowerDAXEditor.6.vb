@@ -113,7 +113,7 @@ Partial Public Class PowerDAXEditor
                     If MyParserObject IsNot Nothing Then
                         ' One selected object without an OLAP object discards the whole selection
                         ' and nothing is inserted, even if earlier items were already joined.
-                        If MyParserObject.OlapObject Is Nothing Then Exit Sub
+                        If MyParserObject.ServerObject Is Nothing Then Exit Sub
                         If Not String.IsNullOrEmpty(MyText) Then
                             ' Expressions are joined by commas, so two selected objects A and B
                             ' insert "A,B".
@@ -153,7 +153,7 @@ Partial Public Class PowerDAXEditor
                     If MyParserObject IsNot Nothing Then
                         ' One selected object without an OLAP object discards the whole selection
                         ' and nothing is inserted.
-                        If MyParserObject.OlapObject Is Nothing Then Exit Sub
+                        If MyParserObject.ServerObject Is Nothing Then Exit Sub
                         If Not String.IsNullOrEmpty(MyText) Then
                             MyText = MyText & ","
                         End If

@@ -75,7 +75,7 @@ Partial Public Class PowerMDXEditor
                         End If
                         ' One entry without a value cancels the whole insertion, including
                         ' entries already joined.
-                        If dragDropFunction.Value Is Nothing Then
+                        If dragDropFunction.ServerObject Is Nothing Then
                             Return
                         End If
                         If Not String.IsNullOrEmpty(dragDropFunctionString) Then
@@ -141,7 +141,7 @@ Partial Public Class PowerMDXEditor
                         If dragDropFunctions Is Nothing Then
                             Continue For
                         End If
-                        If dragDropFunctions.Value Is Nothing Then
+                        If dragDropFunctions.ServerObject Is Nothing Then
                             Return
                         End If
                         If Not String.IsNullOrEmpty(hierarchyFunctionString) Then

@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
             ' The first true case wins, so a measures hierarchy that is also flagged as time gets
             ' the measures icon.
             Select Case True
-                Case MyHierarchy.Hierarchy.IsMeasures
+                Case MyHierarchy.Hierarchy.IsMeasureHierarchy
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(54)
                 Case MyHierarchy.Hierarchy.IsTime
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(51)
@@ -121,7 +121,7 @@ Partial Public Class PowerPanels
             MyRibbonButtonReplaceMenu.Text = "Organize Measures"
             MyRibbonButtonReplaceMenu.ToolTip = "Organize Measures"
 
-            If Not MyHierarchy.Hierarchy.IsMeasures Then
+            If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
 
                 MyRibbonButtonReplaceMenu.Text = "Organize Members"
                 MyRibbonButtonReplaceMenu.ToolTip = "Organize Members"

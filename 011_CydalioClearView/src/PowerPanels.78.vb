@@ -118,7 +118,7 @@ Partial Public Class PowerPanels
         ' The first true case wins, so a hierarchy flagged both as measures and as time gets the
         ' measures image. Reordering these cases changes the icon for such hierarchies.
         Select Case True
-            Case MyPivotHierarchy.Hierarchy.IsMeasures
+            Case MyPivotHierarchy.Hierarchy.IsMeasureHierarchy
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(54)
             Case MyPivotHierarchy.Hierarchy.IsTime
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(51)
@@ -169,7 +169,7 @@ Partial Public Class PowerPanels
 
         ' A measures hierarchy gets no view section. A hierarchy with no levels gets the view
         ' label but no view buttons.
-        If Not MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionViewLabel))
             If MyPivotHierarchy.Levels.Count > 0 Then
                 ' Members and Pivot share a toggle group, so only one can be pressed at a time.
@@ -200,7 +200,7 @@ Partial Public Class PowerPanels
         NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionOrganizeLabel))
         OrganizeCVHierarchyRibbonButton.SmallImage = Me.ImageList16.Images(45)
         AddHandler OrganizeCVHierarchyRibbonButton.Click, AddressOf OnMenuOrganizeHierarchy
-        If MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             OrganizeCVHierarchyRibbonButton.Text = ResourcesControl.DimensionOrganizeMeasuresMenu & "..."
         Else
             OrganizeCVHierarchyRibbonButton.Text = ResourcesControl.DimensionOrganizeMembersMenu & "..."
@@ -217,7 +217,7 @@ Partial Public Class PowerPanels
         NewCVCalculatedMemberRibbonButton = New CVRibbonButton
         CalcMemEditMenu = New RibbonMenu
         CalcMemRemMenu = New RibbonMenu
-        If MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             CalcMemLabel.SmallImage = Me.ImageList16.Images(78)
             CalcMemLabel.Text = ResourcesControl.DimensionCalcMeasureLabel
             NewCVCalculatedMemberRibbonButton.Text = ResourcesControl.DimensionNewMenu & "..."
@@ -335,7 +335,7 @@ Partial Public Class PowerPanels
         NewRibbonSplitButton.Items.Add(CalcSetRemMenu)
 
         ' Hierarchy functions are not offered for the measures hierarchy.
-        If Not MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             FunctionsLabel = New RibbonLabel
             FunctionsLabel.Text = ResourcesControl.DimensionFunctionsLabel
             FunctionsLabel.Tag = MyPivotHierarchy

@@ -79,8 +79,8 @@ Partial Public Class PowerPanels
                         For Each parserObject As ParserObject In data.Attributes
                             ' This compares exact types, so a subclass of Member is skipped,
                             ' unlike with TypeOf ... Is.
-                            If parserObject.OlapObject IsNot Nothing AndAlso parserObject.OlapObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member) Then
-                                Dim hierarchy As Cydalio.Connectors.Olap.Hierarchy = DirectCast(parserObject.OlapObject, Cydalio.Connectors.Olap.Member).Hierarchy
+                            If parserObject.ServerObject IsNot Nothing AndAlso parserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member) Then
+                                Dim hierarchy As Cydalio.Connectors.Olap.Hierarchy = DirectCast(parserObject.ServerObject, Cydalio.Connectors.Olap.Member).Hierarchy
                                 If hierarchy IsNot Nothing Then
                                     Dim button As New RibbonButton()
                                     Dim caption As String = hierarchy.Caption
@@ -88,7 +88,7 @@ Partial Public Class PowerPanels
                                     ' Select Case True takes the first true flag, so a hierarchy
                                     ' that is both time and parent-child gets the time image.
                                     Select Case True
-                                        Case hierarchy.IsMeasures
+                                        Case hierarchy.IsMeasureHierarchy
                                             button.SmallImage = Me.SmallImages.Images(54)
                                         Case hierarchy.IsTime
                                             button.SmallImage = Me.SmallImages.Images(51)

@@ -137,7 +137,7 @@ Partial Public Class PowerPanels
                     ' The first true case wins, so a measures hierarchy gets image 54 even if
                     ' another flag is also set.
                     Select Case True
-                        Case hierarchy.IsMeasures
+                        Case hierarchy.IsMeasureHierarchy
                             btn.SmallImage = ImageListHierarchy.Images(54)
                         Case hierarchy.IsParentChild
                             btn.SmallImage = ImageListHierarchy.Images(51)
@@ -251,7 +251,7 @@ Partial Public Class PowerPanels
                     For Each o In rsData.Slicers
                         ' A slicer without a Value leaves the whole method, so that slicer and any
                         ' after it get no button.
-                        If o.Value Is Nothing Then
+                        If o.ServerObject Is Nothing Then
                             Exit Sub
                         End If
                         btn = New C1.Win.C1Ribbon.RibbonButton

@@ -95,7 +95,7 @@ Partial Public Class PowerWindow
             ' The first true case wins, so a hierarchy flagged as both measures and time gets the
             ' measures icon.
             Select Case True
-                Case MyHierarchy.Hierarchy.IsMeasures
+                Case MyHierarchy.Hierarchy.IsMeasureHierarchy
                     MyMenu.SmallImage = Me.HierarchyImages.Images(54)
                 Case MyHierarchy.Hierarchy.IsParentChild
                     MyMenu.SmallImage = Me.HierarchyImages.Images(51)
@@ -127,7 +127,7 @@ Partial Public Class PowerWindow
             MyButton.Text = "Organize Measures"
             MyButton.ToolTip = "Organize Measures"
 
-            If Not MyHierarchy.Hierarchy.IsMeasures Then
+            If Not MyHierarchy.Hierarchy.IsMeasureHierarchy Then
                 MyButton.Text = "Organize Members"
                 MyButton.ToolTip = "Organize Members"
             End If

@@ -44,7 +44,7 @@ Partial Public Class PowerWindow
 
         ' Image
         Select Case True
-            Case MyPivotHierarchy.Hierarchy.IsMeasures
+            Case MyPivotHierarchy.Hierarchy.IsMeasureHierarchy
                 MainSplitButton.LargeImage = Me.ImageList32.Images(54)
             Case MyPivotHierarchy.Hierarchy.IsAttributeHierarchy
                 MainSplitButton.LargeImage = Me.ImageList32.Images(51)
@@ -94,7 +94,7 @@ Partial Public Class PowerWindow
         MainSplitButton.ToolTip = SetProperty
 
         ' View
-        If Not MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             MainSplitButton.Items.Add(New RibbonLabel(My.Resources.View))
             ' The View choices appear only when the hierarchy has members selected on the axis.
             ' Members and Pivot share one toggle group. VisualTotals sits outside the group and
@@ -126,7 +126,7 @@ Partial Public Class PowerWindow
         MainSplitButton.Items.Add(New RibbonLabel(My.Resources.Hierarchy))
         OrganizeHierarchyButton.SmallImage = Me.ImageList16.Images(45)
         AddHandler OrganizeHierarchyButton.Click, AddressOf OnMenuOrganizeHierarchy
-        If MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             OrganizeHierarchyButton.Text = My.Resources.OrganizeMeasures & "..."
         Else
             OrganizeHierarchyButton.Text = My.Resources.OrganizeMembers & "..."
@@ -147,7 +147,7 @@ Partial Public Class PowerWindow
         Dim RemoveCalculatedMeasureMenu As New RibbonMenu()
         ' Both branches give the New button the same text. Only the label text and image tell
         ' calculated measures apart from calculated members.
-        If MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             CalculatedMeasureLabel.SmallImage = Me.ImageList16.Images(78)
             CalculatedMeasureLabel.Text = My.Resources.CalculatedMeasures
             NewCalculatedMeasureButton.Text = My.Resources.NewItem & "..."
@@ -271,7 +271,7 @@ Partial Public Class PowerWindow
         ' ****************************************
         ' CreateHierarchyFunction
         ' ****************************************
-        If Not MyPivotHierarchy.Hierarchy.IsMeasures Then
+        If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             Dim HierarchyFunctionLabel As New RibbonLabel()
             HierarchyFunctionLabel.Text = My.Resources.Functions
             HierarchyFunctionLabel.Tag = MyPivotHierarchy

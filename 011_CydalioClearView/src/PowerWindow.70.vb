@@ -48,7 +48,7 @@ Partial Public Class PowerWindow
         ' dropped.
         If PivotTable(Me) Is Nothing Then Exit Sub
 
-        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasures Then
+        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasureHierarchy Then
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.ShiftToTopLeft, pHierarchy)
         Else
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.ShiftToTopLeft, pHierarchy)
@@ -87,7 +87,7 @@ Partial Public Class PowerWindow
 
         If PivotTable(Me) Is Nothing Then Exit Sub
 
-        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasures Then
+        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasureHierarchy Then
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.ShiftToBottomRight, pHierarchy)
         Else
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.ShiftToBottomRight, pHierarchy)
@@ -127,7 +127,7 @@ Partial Public Class PowerWindow
         If PivotTable(Me) Is Nothing Then Exit Sub
 
         ' A measures hierarchy gets OrganizeMeasures; every other hierarchy gets plain Organize.
-        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasures Then
+        If CType(pHierarchy, Cydalio.Connectors.Olap.Hierarchy).IsMeasureHierarchy Then
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.OrganizeMeasures, pHierarchy)
         Else
             PivotTable(Me).OrganizeHierarchy(PivotTableOperations.Organize, pHierarchy)

@@ -77,8 +77,8 @@ Partial Public Class PowerWindow
                             Dim ribbonSegment As RibbonButton
                             ' The exact type is compared, so only columns whose OLAP object is a
                             ' Member itself, not a subclass, get a dimension button.
-                            If assignedItem.OlapObject IsNot Nothing AndAlso assignedItem.OlapObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member) Then
-                                dimension = CType(CType(assignedItem.OlapObject, Cydalio.Connectors.Olap.Member).Parent, Cydalio.Connectors.Olap.Hierarchy)
+                            If assignedItem.ServerObject IsNot Nothing AndAlso assignedItem.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member) Then
+                                dimension = CType(CType(assignedItem.ServerObject, Cydalio.Connectors.Olap.Member).Parent, Cydalio.Connectors.Olap.Hierarchy)
                                 If dimension IsNot Nothing Then
                                     ribbonSegment = New RibbonButton
                                     columnName = CType(dimension.DisplayName, String)
@@ -87,7 +87,7 @@ Partial Public Class PowerWindow
                                     ' hierarchy that is both measures and time gets the measures
                                     ' image.
                                     Select Case True
-                                        Case dimension.IsMeasures
+                                        Case dimension.IsMeasureHierarchy
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(54)
                                         Case dimension.IsTime
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(51)
