@@ -29,7 +29,7 @@ Partial Public Class CommentExplorer
     Friend Overloads Sub InitialiseControlState(Optional ByVal MyCheck As Boolean = False)
         Dim MyLoad As Boolean
 
-        Me.rtb.Text = ""
+        Me.RTBComments.Text = ""
         Me.ItemsRequireInitialisation = False
 
         ' A null Comments value or any load failure is swallowed, leaving the box empty.
@@ -43,9 +43,9 @@ Partial Public Class CommentExplorer
                 MyLoad = D.Comments.StartsWith("{\rtf")
 
                 If MyLoad Then
-                    Me.rtb.Rtf = D.Comments
+                    Me.RTBComments.Rtf = D.Comments
                 Else
-                    Me.rtb.Text = D.Comments
+                    Me.RTBComments.Text = D.Comments
                 End If
             End If
 
@@ -55,7 +55,7 @@ Partial Public Class CommentExplorer
 
         ' OpenFile runs only when a check was requested and text was loaded.
         If MyCheck Then
-            MyLoad = Me.rtb.Text <> ""
+            MyLoad = Me.RTBComments.Text <> ""
         Else
             MyLoad = False
         End If
@@ -78,11 +78,11 @@ Partial Public Class CommentExplorer
     Friend Function GetComments(ByVal MyComments As String) As String
         Dim MyReturn As String
 
-        Me.rtb.Text = ""
+        Me.RTBComments.Text = ""
 
         Me.OpenFile(MyComments)
 
-        MyReturn = Me.rtb.Text
+        MyReturn = Me.RTBComments.Text
 
         Return MyReturn
     End Function
@@ -162,21 +162,21 @@ Partial Public Class CommentExplorer
             MyCheck = MyExtension = ".RTF"
 
             If MyCheck Then
-                Me.rtb.LoadFile(Me.OpenFileDialog1.FileName, RichTextBoxStreamType.RichText)
+                Me.RTBComments.LoadFile(Me.OpenFileDialog1.FileName, RichTextBoxStreamType.RichText)
             Else
                 MyFile = New StreamReader(Me.OpenFileDialog1.FileName)
-                Me.rtb.Text = MyFile.ReadToEnd
+                Me.RTBComments.Text = MyFile.ReadToEnd
 
                 ' Resets offset and indent left over from earlier RTF content.
-                Me.rtb.SelectionCharOffset = 0
-                Me.rtb.SelectionIndent = 0
+                Me.RTBComments.SelectionCharOffset = 0
+                Me.RTBComments.SelectionIndent = 0
 
                 MyFile.Close()
                 MyFile = Nothing
             End If
 
             ' A freshly opened file counts as unmodified.
-            Me.rtb.Modified = False
+            Me.RTBComments.Modified = False
 
         Catch Exp As Exception
 
@@ -227,7 +227,7 @@ Partial Public Class CommentExplorer
         Dim NewComment As String
         Dim myErrorInfo As ApplicationError
 
-        MyComment = Me.rtb.Text
+        MyComment = Me.RTBComments.Text
         ' Reading CommentFile creates the temporary folder on first use; an empty path means the
         ' unconverted box text is returned.
         MyCheck = Me.CommentFile = ""
@@ -238,7 +238,7 @@ Partial Public Class CommentExplorer
         End If
 
         Try
-            Me.rtb.SaveFile(Me.CommentFile)
+            Me.RTBComments.SaveFile(Me.CommentFile)
 
             MyCheck = IO.File.Exists(Me.CommentFile)
 
@@ -296,7 +296,7 @@ Partial Public Class CommentExplorer
             MyCheck = IO.File.Exists(Me.CommentFile)
 
             If MyCheck Then
-                Me.rtb.LoadFile(Me.CommentFile, RichTextBoxStreamType.RichText)
+                Me.RTBComments.LoadFile(Me.CommentFile, RichTextBoxStreamType.RichText)
             End If
 
         Catch Exp As Exception
@@ -319,7 +319,7 @@ Partial Public Class CommentExplorer
 
             ' Saving stores RTF markup, so the "{\rtf" check in InitialiseControlState reloads it
             ' with its formatting.
-            MyWorkbook.Comments = Me.rtb.Rtf
+            MyWorkbook.Comments = Me.RTBComments.Rtf
 
         Catch Exp As Exception
 
@@ -329,9 +329,9 @@ Partial Public Class CommentExplorer
     Private Sub TSButtonNew_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim MyCheck As Boolean
 
-        MyCheck = Me.rtb.Modified
+        MyCheck = Me.RTBComments.Modified
 
-        Me.rtb.Clear()
+        Me.RTBComments.Clear()
     End Sub
 
     Private Sub TSButtonOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -344,10 +344,10 @@ Partial Public Class CommentExplorer
         Try
             ' SelectionFont is Nothing when the selection spans several fonts, so the dialog then
             ' opens without a preset font.
-            MyCheck = Me.rtb.SelectionFont IsNot Nothing
+            MyCheck = Me.RTBComments.SelectionFont IsNot Nothing
 
             If MyCheck Then
-                Me.FontDialog1.Font = Me.rtb.SelectionFont
+                Me.FontDialog1.Font = Me.RTBComments.SelectionFont
             Else
                 Me.FontDialog1.Font = Nothing
             End If
@@ -357,7 +357,7 @@ Partial Public Class CommentExplorer
             MyCheck = Me.FontDialog1.ShowDialog() = Windows.Forms.DialogResult.OK
 
             If MyCheck Then
-                Me.rtb.SelectionFont = Me.FontDialog1.Font
+                Me.RTBComments.SelectionFont = Me.FontDialog1.Font
             End If
 
         Catch Exp As Exception
@@ -371,12 +371,12 @@ Partial Public Class CommentExplorer
 
             ' The dialog starts from the control's fore colour, not the selection's colour, but
             ' the choice applies only to the selection.
-            Me.ColorDialog1.Color = Me.rtb.ForeColor
+            Me.ColorDialog1.Color = Me.RTBComments.ForeColor
 
             MyCheck = Me.ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK
 
             If MyCheck Then
-                Me.rtb.SelectionColor = Me.ColorDialog1.Color
+                Me.RTBComments.SelectionColor = Me.ColorDialog1.Color
             End If
 
         Catch Exp As Exception
@@ -387,7 +387,7 @@ Partial Public Class CommentExplorer
     Private Sub TSButtonLeft_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
 
-            Me.rtb.SelectionAlignment = HorizontalAlignment.Left
+            Me.RTBComments.SelectionAlignment = HorizontalAlignment.Left
 
         Catch Exp As Exception
 

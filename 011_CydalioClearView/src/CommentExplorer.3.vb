@@ -175,18 +175,18 @@ Partial Public Class CommentExplorer
 
             ' Each right-click starts with all three items disabled, so none stays enabled from an
             ' earlier click.
-            Me.mnuCopy.Enabled = False
-            Me.mnuCut.Enabled = False
-            Me.mnuPaste.Enabled = False
+            Me.MenuCopy.Enabled = False
+            Me.MenuCut.Enabled = False
+            Me.MenuPaste.Enabled = False
 
-            Me.mnuUndo.Enabled = Me.RTBComments.CanUndo
+            Me.MenuUndo.Enabled = Me.RTBComments.CanUndo
 
-            Me.mnuRedo.Enabled = Me.RTBComments.CanRedo
+            Me.MenuRedo.Enabled = Me.RTBComments.CanRedo
 
             ' Cut and copy are enabled only when at least one character is selected.
             If Me.RTBComments.SelectedText.Length > 0 Then
-                Me.mnuCopy.Enabled = True
-                Me.mnuCut.Enabled = True
+                Me.MenuCopy.Enabled = True
+                Me.MenuCut.Enabled = True
             End If
 
             Dim p As Point
@@ -198,7 +198,7 @@ Partial Public Class CommentExplorer
 
                 ' Paste is enabled whenever the clipboard holds any data object, whatever its
                 ' format; if reading the clipboard fails, paste stays disabled.
-                Me.mnuPaste.Enabled = Not iDataObject Is Nothing
+                Me.MenuPaste.Enabled = Not iDataObject Is Nothing
 
             Catch ex As Exception
             End Try

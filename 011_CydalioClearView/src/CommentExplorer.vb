@@ -82,11 +82,11 @@ Partial Public Class CommentExplorer
             MyS.Close()
 
             ' The same icon is shared by the toolbar button and its matching context menu entry.
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuBoldString))
-            Me.contextmenuRTB.Items.Add(New ToolStripSeparator())
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuBoldString))
+            Me.PopupMenu.Items.Add(New ToolStripSeparator())
 
-            CType(Me.contextmenuRTB.Items(0), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.B), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(0), ToolStripMenuItem), MyIcon)
+            CType(Me.PopupMenu.Items(0), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.B), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(0), ToolStripMenuItem), MyIcon)
 
             ' ... Prepare Italic Menu
 
@@ -94,9 +94,9 @@ Partial Public Class CommentExplorer
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnItalic, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuItalicString))
-            CType(Me.contextmenuRTB.Items(2), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.I), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(2), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuItalicString))
+            CType(Me.PopupMenu.Items(2), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.I), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(2), ToolStripMenuItem), MyIcon)
 
             '... Prepare Underline Menu
 
@@ -104,30 +104,30 @@ Partial Public Class CommentExplorer
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnUnderline, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuUnderlineString))
-            CType(Me.contextmenuRTB.Items(4), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.U), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(4), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuUnderlineString))
+            CType(Me.PopupMenu.Items(4), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.U), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(4), ToolStripMenuItem), MyIcon)
 
-            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
             '... Prepare Font Menu
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Font.ico")
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnFonts, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.FontString & "..."))
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(6), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.FontString & "..."))
+            PrepareMenuItem(CType(Me.PopupMenu.Items(6), ToolStripMenuItem), MyIcon)
 
-            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
             '... Prepare Left Menu
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Left.ico")
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnLeft, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuLeftString))
-            CType(Me.contextmenuRTB.Items(8), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.L), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(8), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuLeftString))
+            CType(Me.PopupMenu.Items(8), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.L), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(8), ToolStripMenuItem), MyIcon)
 
             '... Prepare Centre Menu
 
@@ -135,9 +135,9 @@ Partial Public Class CommentExplorer
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnCenter, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuCentreString))
-            CType(Me.contextmenuRTB.Items(9), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.E), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(9), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuCentreString))
+            CType(Me.PopupMenu.Items(9), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.E), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(9), ToolStripMenuItem), MyIcon)
 
             '... Prepare Right Menu
 
@@ -145,11 +145,11 @@ Partial Public Class CommentExplorer
             MyIcon = New Icon(MyS)
             PrepareToolButton(Me.btnRight, MyIcon)
             MyS.Close()
-            Me.contextmenuRTB.Items.Add(New ToolStripMenuItem(My.Resources.MenuRightString))
-            CType(Me.contextmenuRTB.Items(10), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.R), Keys)
-            PrepareMenuItem(CType(Me.contextmenuRTB.Items(10), ToolStripMenuItem), MyIcon)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuRightString))
+            CType(Me.PopupMenu.Items(10), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.R), Keys)
+            PrepareMenuItem(CType(Me.PopupMenu.Items(10), ToolStripMenuItem), MyIcon)
 
-            Me.contextmenuRTB.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
 
             ' MenuBackColor, MenuPaste and MenuSelectAll are kept in WithEvents fields, so
             ' handlers can be attached to them by name.
@@ -160,7 +160,7 @@ Partial Public Class CommentExplorer
             MyIcon.Dispose()
             MyS.Close()
             PrepareMenuItem(Me.MenuBackColor, MyIcon)
-            Me.contextmenuRTB.Items.Add(MenuBackColor)
+            Me.PopupMenu.Items.Add(MenuBackColor)
 
             Me.MenuPaste = New ToolStripMenuItem(My.Resources.MenuPasteString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Paste.ico")
@@ -168,7 +168,7 @@ Partial Public Class CommentExplorer
             PrepareToolButton(Me.btnPaste, MyIcon)
             MyS.Close()
 
-            Me.contextmenuRTB.Items.Add(Me.MenuPaste)
+            Me.PopupMenu.Items.Add(Me.MenuPaste)
 
             Me.MenuSelectAll = New ToolStripMenuItem(My.Resources.MenuSelectAllString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Select.ico")
@@ -176,7 +176,7 @@ Partial Public Class CommentExplorer
             PrepareToolButton(Me.btnSelectAll, MyIcon)
             MyS.Close()
 
-            Me.contextmenuRTB.Items.Add(Me.MenuSelectAll)
+            Me.PopupMenu.Items.Add(Me.MenuSelectAll)
 
             MyIcon.Dispose()
         Catch ex As Exception

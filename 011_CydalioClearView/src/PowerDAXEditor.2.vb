@@ -38,17 +38,17 @@ Partial Public Class PowerDAXEditor
 		Me.SourcePanel.Visible = True
 
 		' Windows Forms raises DragOver and DragDrop only when AllowDrop is True.
-		Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
-		AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+		Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
 
 		' A null or empty expression leaves the editor text as the designer set it.
 		If Not String.IsNullOrEmpty(MySource.Expression) Then
-			Me.DAXTextEditor.Text = MySource.Expression
+			Me.MdxEditor.Text = MySource.Expression
 		End If
 
 		' Runs after the text is loaded and the handlers are attached, so it sees the starting
@@ -78,16 +78,16 @@ Partial Public Class PowerDAXEditor
 		Me.mvarIsNew = True
 		Me.SourcePanel.Visible = True
 
-		Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+		Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
 
 		' Unlike the table constructor, the expression is assigned even when it is empty.
-		Me.DAXTextEditor.Text = MyDAXQuery.Expression
+		Me.MdxEditor.Text = MyDAXQuery.Expression
         ' Only this constructor keeps the query; in the other two it stays Nothing.
         Me.mvarDAXQuery = MyDAXQuery
 
@@ -114,13 +114,13 @@ Partial Public Class PowerDAXEditor
         Me.mvarIsNew = True
         Me.SourcePanel.Visible = True
 
-        Me.DAXTextEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
-        AddHandler Me.DAXTextEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
+        Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragDrop, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragDrop)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseUp, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseUp)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf Me.OnActiveTextAreaMouseDown)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyUp, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyUp)
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
 
         Me.DAXOnLoad()
         mvarFirstPass = False
