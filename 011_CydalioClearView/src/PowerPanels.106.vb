@@ -94,15 +94,15 @@ Partial Public Class PowerPanels
         Me.RTBSparklineTypeTrendLine.Name = "RTBSparklineTypeTrendLine"
         Me.RTBSparklineTypeTrendColumn.Name = "RTBSparklineTypeTrendColumn"
 
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeLine)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeColumn)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeWinloss)
-        Me.RTGSparklineType.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeArea)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeScatter)
-        Me.RTGSparklineType.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeTrendLine)
-        Me.RTGSparklineType.Items.Add(Me.RTBSparklineTypeTrendColumn)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeLine)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeColumn)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeWinloss)
+        Me.RGSparklineType.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeArea)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeScatter)
+        Me.RGSparklineType.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeTrendLine)
+        Me.RGSparklineType.Items.Add(Me.RTBSparklineTypeTrendColumn)
 
         'Sparkline Points
         Me.RTBSparklineShowHigh = New C1.Win.C1Ribbon.RibbonCheckBox
@@ -129,14 +129,14 @@ Partial Public Class PowerPanels
         Me.RTBSparklineShowMarkers.Text = "Markers"
         Me.RTBSparklineShowAxis.Text = "Axis"
 
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowHigh)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowLow)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowNegative)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowFirst)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowLast)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowMarkers)
-        Me.RTGSparklineShow.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineShow.Items.Add(Me.RTBSparklineShowAxis)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowHigh)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowLow)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowNegative)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowFirst)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowLast)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowMarkers)
+        Me.RGSparklineShow.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklineShow.Items.Add(Me.RTBSparklineShowAxis)
 
         'Colors
         Me.RCBSparklineColors = New C1.Win.C1Ribbon.RibbonComboBox

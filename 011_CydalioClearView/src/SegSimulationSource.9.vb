@@ -37,24 +37,24 @@ Partial Public Class SegSimulationSource
 
         ' Without a current segmentation there is nothing to store or rerun, so the click changes
         ' nothing.
-        If Me.m_Segmentation Is Nothing Then
+        If Me.mvarSegmentation Is Nothing Then
             Exit Sub
         End If
 
-        m_Segmentation.SetSimulation(CType(Simuation, Cydalio.Common.Analysis.SegementationSimulation))
+        mvarSegmentation.SetSimulation(CType(Simuation, Cydalio.Common.Analysis.SegementationSimulation))
         ' Resetting to Default first means that if no radio button is checked, the segmentation
         ' still gets the default split rather than keeping its previous one.
-        Me.m_Segmentation.Operation = SegmentationEnum.[Default]
+        Me.mvarSegmentation.Operation = SegmentationEnum.[Default]
 
         ' Select Case True runs only the first branch whose button is checked, so the earlier
         ' option wins if more than one is checked.
         Select Case True
             Case Me.RBSegDefault.Checked
-                Me.m_Segmentation.Operation = SegmentationEnum.[Default]
+                Me.mvarSegmentation.Operation = SegmentationEnum.[Default]
             Case Me.RBSegMembers.Checked
-                Me.m_Segmentation.Operation = SegmentationEnum.Members
+                Me.mvarSegmentation.Operation = SegmentationEnum.Members
             Case Me.RBSegContribution.Checked
-                Me.m_Segmentation.Operation = SegmentationEnum.Contribution
+                Me.mvarSegmentation.Operation = SegmentationEnum.Contribution
         End Select
 
         ' FindForm returns Nothing when the control is not yet placed on a form. In that case the
@@ -65,7 +65,7 @@ Partial Public Class SegSimulationSource
             ' not implement it gets the stored settings but no rerun call.
             MyInterfaceList = param.GetType.GetInterface(GetType(Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents).ToString)
             If MyInterfaceList IsNot Nothing AndAlso MyInterfaceList.IsInterface Then
-                CType(param, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents).OnRunSegmentation(Me.m_Segmentation)
+                CType(param, Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents).OnRunSegmentation(Me.mvarSegmentation)
             End If
         End If
 

@@ -156,10 +156,10 @@ Partial Public Class DataRankAnalysis
         End If
 
         'create the menu items if they do not exist
-        If Me.mnuSelectAll Is Nothing Then Me.mnuSelectAll = New ToolStripMenuItem("Select All")
-        If Me.mnuMoveUp Is Nothing Then Me.mnuMoveUp = New ToolStripMenuItem("Move Up")
-        If Me.mnuMoveDown Is Nothing Then Me.mnuMoveDown = New ToolStripMenuItem("Move Down")
-        If Me.mnuDelete Is Nothing Then Me.mnuDelete = New ToolStripMenuItem("Delete")
+        If Me.MenuSelectAll Is Nothing Then Me.MenuSelectAll = New ToolStripMenuItem("Select All")
+        If Me.MenuMoveUp Is Nothing Then Me.MenuMoveUp = New ToolStripMenuItem("Move Up")
+        If Me.MenuMoveDown Is Nothing Then Me.MenuMoveDown = New ToolStripMenuItem("Move Down")
+        If Me.MenuDelete Is Nothing Then Me.MenuDelete = New ToolStripMenuItem("Delete")
 
     End Sub
     ''' <summary>
