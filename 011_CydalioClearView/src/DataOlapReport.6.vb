@@ -45,7 +45,7 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
 
       ' Aggregated member
 
-      If MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate AndAlso MyMember.Functions.Count = 0 Then
+      If MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate AndAlso MyMember.Functions.Count = 0 Then
 
         If PopupMenu.Items.Count > 0 Then
 
@@ -57,7 +57,7 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
         AddHandler MyMenuItem.Click, AddressOf OnMenuAggregate
         MyMenuItem.Tag = MyMember
         PopupMenu.Items.Add(MyMenuItem)
-        MyMenuItem.Checked = (MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate)
+        MyMenuItem.Checked = (MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate)
 
       End If
 
@@ -193,7 +193,7 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
           MyMenuItem = New ToolStripMenuItem("Aggregate")
           AddHandler MyMenuItem.Click, AddressOf OnMenuAggregate
           MyMenuItem.Tag = MyMember
-          MyMenuItem.Checked = (MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate)
+          MyMenuItem.Checked = (MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate)
 
           ' PeriodsToDate is offered only while the member is not aggregated. The separator
           ' keeps Aggregate last.
@@ -251,13 +251,13 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
 
         ' Toggles only between Aggregate and None. Any other ParallelPeriod value is left
         ' unchanged.
-        If MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate Then
+        If MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate Then
 
           MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.None
 
         ElseIf MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.None Then
 
-          MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate
+          MyMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate
 
         End If
 
@@ -274,13 +274,13 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
 
         MyCVRangeMember = DirectCast(mySenderMenu.Tag, Connectors.Olap.CVRangeMember)
 
-        If MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate Then
+        If MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate Then
 
           MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.None
 
         ElseIf MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.None Then
 
-          MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.Aggregate
+          MyCVRangeMember.ParallelPeriod = Olap.Data.ParallelPeriodOption.PP_Aggregate
 
         End If
 

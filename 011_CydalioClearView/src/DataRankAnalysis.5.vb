@@ -97,8 +97,8 @@ Partial Class DataRankAnalysis
                         MyHierarchies(ArrayPosition) = CType(CType(Item.Tag, CalculatedMember).Level.Hierarchy.Name, String)
 
                     Case Item.Tag.GetType() Is GetType(CalculatedSet)
-                        MyDimensions(ArrayPosition) = CType(CType(Item.Tag, CalculatedSet).Hierarchy.Dimension.Name, String)
-                        MyHierarchies(ArrayPosition) = CType(CType(Item.Tag, CalculatedSet).Hierarchy.Name, String)
+                        MyDimensions(ArrayPosition) = CType(CType(Item.Tag, CalculatedSet).Heirarchy.Dimension.Name, String)
+                        MyHierarchies(ArrayPosition) = CType(CType(Item.Tag, CalculatedSet).Heirarchy.Name, String)
 
                     Case Item.Tag.GetType() Is GetType(Measure)
                         MyDimensions(ArrayPosition) = CType(CType(Item.Tag, Measure).Dimension.Name, String)

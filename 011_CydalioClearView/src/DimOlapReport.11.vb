@@ -82,7 +82,7 @@ Partial Public Class DimOlapReport
                 result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
-                hierarchy = CType(menuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                hierarchy = CType(menuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                 If hierarchy Is Nothing Then Exit Sub
                 hierarchy.Remove(cal_set)
                 Me.OnMenuRefresh(Nothing, EventArgs.Empty)

@@ -77,7 +77,7 @@ Partial Public Class DimOlapReport
 
             MyCalculatedSet = CType(MyMenu.Tag, CalculatedSet)
 
-            MySetHierarchy = CType(CType(MyMenu.Tag, CalculatedSet).Hierarchy, Hierarchy)
+            MySetHierarchy = CType(CType(MyMenu.Tag, CalculatedSet).Heirarchy, Hierarchy)
             If MySetHierarchy Is Nothing Then Exit Sub
 
             SetChangeMade = False

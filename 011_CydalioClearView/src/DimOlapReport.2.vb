@@ -26,14 +26,14 @@ Partial Public Class DimOlapReport
             ' Undefined checks all three placement options; otherwise only the axis the hierarchy
             ' sits on is checked. For example, a hierarchy on Columns leaves only MenuAddToColumns
             ' checked.
-            MenuAddToRows.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.Undefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.Rows)
-            MenuAddToColumns.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.Undefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.Columns)
-            MenuAddToFilter.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.Undefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.Filter)
+            MenuAddToRows.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.AxisIndexUndefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.Rows)
+            MenuAddToColumns.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.AxisIndexUndefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.Columns)
+            MenuAddToFilter.Checked = (IndexColumn = Olap.Data.PivotAxisIndex.AxisIndexUndefined OrElse IndexColumn = Olap.Data.PivotAxisIndex.AxisIndexFilter)
 
             'We get the subcube axis index.
             IndexSubcube = ParseSubcubeCommand_GetAxisIndex(MyParserBuilder, MyDimension.Hierarchies(0))
             ' Checked when the subcube parse gives Undefined or NoAxis.
-            MenuAddToSubcube.Checked = (IndexSubcube = Olap.Data.PivotAxisIndex.Undefined OrElse IndexSubcube = Olap.Data.PivotAxisIndex.NoAxis)
+            MenuAddToSubcube.Checked = (IndexSubcube = Olap.Data.PivotAxisIndex.AxisIndexUndefined OrElse IndexSubcube = Olap.Data.PivotAxisIndex.NoAxis)
 
             'We clear the sub menus.
             MenuAddToRows.DropDownItems.Clear()

@@ -35,12 +35,12 @@ Partial Public Class DimOlapReport
         lAxisIndexOfMyHierarchy = MyParserBuilder.GetMaximumIndexOf(MyHierarchy)
         MenuAddToRows.Enabled = (lAxisIndexOfMyHierarchy = PivotAxisIndex.None OrElse lAxisIndexOfMyHierarchy = PivotAxisIndex.Rows)
         MenuAddToColumns.Enabled = (lAxisIndexOfMyHierarchy = PivotAxisIndex.None OrElse lAxisIndexOfMyHierarchy = PivotAxisIndex.Columns)
-        MenuAddToFilter.Enabled = (lAxisIndexOfMyHierarchy = PivotAxisIndex.None OrElse lAxisIndexOfMyHierarchy = PivotAxisIndex.Filter)
+        MenuAddToFilter.Enabled = (lAxisIndexOfMyHierarchy = PivotAxisIndex.None OrElse lAxisIndexOfMyHierarchy = PivotAxisIndex.AxisIndexFilter)
 
         ' The subcube position is checked separately, so subcube placement does not depend on
         ' the axis placement.
         lSubcubeIndexOfMyHierarchy = MyParserBuilder.GetSubcubeIndexOf(MyHierarchy)
-        MenuAddToSubcube.Enabled = (lSubcubeIndexOfMyHierarchy = PivotAxisIndex.None OrElse lSubcubeIndexOfMyHierarchy = PivotAxisIndex.Subcube)
+        MenuAddToSubcube.Enabled = (lSubcubeIndexOfMyHierarchy = PivotAxisIndex.None OrElse lSubcubeIndexOfMyHierarchy = PivotAxisIndex.AxisIndexSubcube)
 
         ' The Menu* items are reused on every call, so their old sub-items must be cleared or
         ' they would pile up.
@@ -63,7 +63,7 @@ Partial Public Class DimOlapReport
         PopupMenu.Items.Add(New ToolStripSeparator)
         PopupMenu.Items.Add(MenuAddToSubcube)
 
-        lIsParentChild = MyHierarchy.IsParentChild
+        lIsParentChild = MyHierarchy.IsParentChildHierarchy
 
         ' Parent-child hierarchies get only a member-selection item, with no level list.
         ' Unlike the path below, its Tag is the plain Hierarchy.

@@ -50,12 +50,12 @@ Partial Public Class DimOlapReport
         ' example, a level on Columns leaves only Add To Columns enabled among these three.
         MenuAddToRows.Enabled = (AxisIndex = PivotAxisIndex.None OrElse AxisIndex = PivotAxisIndex.Rows)
         MenuAddToColumns.Enabled = (AxisIndex = PivotAxisIndex.None OrElse AxisIndex = PivotAxisIndex.Columns)
-        MenuAddToFilter.Enabled = (AxisIndex = PivotAxisIndex.None OrElse AxisIndex = PivotAxisIndex.Filter)
+        MenuAddToFilter.Enabled = (AxisIndex = PivotAxisIndex.None OrElse AxisIndex = PivotAxisIndex.AxisIndexFilter)
 
         ' Subcube placement is read separately, so this item's state does not depend on the row,
         ' column or filter placement.
         SubcubeAxisIndex = MyParserBuilder.GetSubcubeAxisIndex(MyLevel.UniqueName)
-        MenuAddToSubcube.Enabled = (SubcubeAxisIndex = PivotAxisIndex.None OrElse SubcubeAxisIndex = PivotAxisIndex.Subcube)
+        MenuAddToSubcube.Enabled = (SubcubeAxisIndex = PivotAxisIndex.None OrElse SubcubeAxisIndex = PivotAxisIndex.AxisIndexSubcube)
 
         ' These menu items are reused on every call, so their old submenu entries must be cleared
         ' or they would pile up across levels.

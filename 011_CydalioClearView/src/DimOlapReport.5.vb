@@ -38,7 +38,7 @@ Partial Public Class DimOlapReport
             PopupMenu.Items.Add(New ToolStripSeparator)
         End If
         'ClearView Request PP-229 AND PP-198 - Ignore AllDatekey
-        If CurrentMemberAxisIndex <> PivotAxisIndex.None AndAlso CurrentMemberAxisIndex <> PivotAxisIndex.SubCube Then bMenuRequired = True
+        If CurrentMemberAxisIndex <> PivotAxisIndex.None AndAlso CurrentMemberAxisIndex <> PivotAxisIndex.AxisIndexSubcube Then bMenuRequired = True
         bAxisAvailable = False
         ' Both branches add the search item, so it comes before the other entries whatever the
         ' member's axis.
@@ -70,7 +70,7 @@ Partial Public Class DimOlapReport
                         bLevelSubMenuExists = DetermineLevelSubmenu(Temp, NewItem, MyCVMember, MaxMembersForSubMenu, CurrentMemberAxisIndex, MaxAxisMembersSubMenu, bAxisAvailable)
 
                         'ClearView Request PP-1039: Modify "As Filter" verbiage
-                    ElseIf (CurrentMemberAxisIndex = PivotAxisIndex.Filter) Then
+                    ElseIf (CurrentMemberAxisIndex = PivotAxisIndex.AxisIndexFilter) Then
                         NewItem = New ToolStripMenuItem(_OlapReportSubcubeDescendants & vbTab & BuildLevelMethodText(MyLevel, DescendantsMethodText))
                         bLevelSubMenuExists = DetermineLevelSubmenu(MyLevel, NewItem, MyCVMember, MaxMembersForSubMenu, CurrentMemberAxisIndex, MaxAxisMembersSubMenu, bAxisAvailable)
                     Else
@@ -158,7 +158,7 @@ Partial Public Class DimOlapReport
                     ' MenuLastValueLevel is set, and never while the member sits on the subcube
                     ' axis.
                     bLevelSubMenuExists = (MenuLastValueLevel IsNot Nothing)
-                    If CurrentMemberAxisIndex <> PivotAxisIndex.SubCube AndAlso bLevelSubMenuExists Then
+                    If CurrentMemberAxisIndex <> PivotAxisIndex.AxisIndexSubcube AndAlso bLevelSubMenuExists Then
                         ParentMenu = New ToolStripMenuItem("FirstChild", Nothing, AddressOf OnMenuAddToRows)
                         ParentMenu.DropDownItems.Add(FirstAncestorList)
                         'ClearView Request PP-229 Move Children sub menu to Axis menus

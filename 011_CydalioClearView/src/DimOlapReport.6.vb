@@ -111,7 +111,7 @@ Partial Public Class DimOlapReport
         MyAxis = MyParserBuilder.GetLevelAxis(MyMember.UniqueName)
         MenuAddToRows.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.Rows)
         MenuAddToColumns.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.Columns)
-        MenuAddToFilter.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.Filter)
+        MenuAddToFilter.Enabled = (MyAxis = PivotAxisIndex.None OrElse MyAxis = PivotAxisIndex.AxisIndexFilter)
         ' Subcube placement is checked with GetMeasureAxis rather than the level axis, so it
         ' is enabled regardless of the rows, columns or filter placement.
         MyAttributeAxis = MyParserBuilder.GetMeasureAxis(MyMember.UniqueName)

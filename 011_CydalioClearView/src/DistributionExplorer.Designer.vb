@@ -47,7 +47,7 @@ Partial Class DistributionExplorer
         Me.TabMain.Name = "TabMain"
         Me.TabMain.OverlapTabs = False
         Me.TabMain.RoundedCorners = True
-        Me.TabMain.SelectedIndex = 0
+        Me.TabMain.SelectedPageIndex = 0
         Me.TabMain.SelectedTab = Me.PageRange
         Me.TabMain.ShowArrows = True
         Me.TabMain.Size = New System.Drawing.Size(200, 400)

@@ -93,7 +93,7 @@ Partial Public Class DockMultiReport
 
                                 ' A viewer with an empty server URL never matches. The comparison
                                 ' is ordinal and case-sensitive, and MyServer must not be Nothing.
-                                If Not String.IsNullOrEmpty(SinglePanelViewerSource.ReportServerUrl) AndAlso String.Equals(MyServer.Url, SinglePanelViewerSource.ReportServerUrl) Then
+                                If Not String.IsNullOrEmpty(SinglePanelViewerSource.ServerUrl) AndAlso String.Equals(MyServer.Url, SinglePanelViewerSource.ServerUrl) Then
                                     aSmartPanel.ClearPanel()
                                     If aSmartPanel.IsEmpty Then
                                         Found = True

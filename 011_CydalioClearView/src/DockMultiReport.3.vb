@@ -63,7 +63,7 @@ Partial Public Class DockMultiReport
                 Me.SheetController.UseSheetSource(MySheetSource)
 
                 ' Execute is gated on the panel's stored mode matching the mode it was built with.
-                If MyPanelType.MyQueryUsageMode = QueryUsageMode.VisualControls Then
+                If MyPanelType.QueryUsageMode = QueryUsageMode.VisualControls Then
                     MySheetSource.Execute()
                 End If
 
@@ -92,7 +92,7 @@ Partial Public Class DockMultiReport
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
 
-                If MyPanelType.MyQueryUsageMode = QueryUsageMode.Segmentation Then
+                If MyPanelType.QueryUsageMode = QueryUsageMode.Segmentation Then
                     MySheetSource.Execute()
                 End If
 
@@ -124,7 +124,7 @@ Partial Public Class DockMultiReport
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
 
-                If MyPanelType.MyQueryUsageMode = QueryUsageMode.RankTrend Then
+                If MyPanelType.QueryUsageMode = QueryUsageMode.RankTrend Then
                     MySheetSource.Execute()
                 End If
 
@@ -153,7 +153,7 @@ Partial Public Class DockMultiReport
                 MySheetSource.Initialize()
                 Me.SheetController.UseSheetSource(MySheetSource)
 
-                If MyPanelType.MyQueryUsageMode = QueryUsageMode.VisualControls Then
+                If MyPanelType.QueryUsageMode = QueryUsageMode.VisualControls Then
                     MySheetSource.Execute()
                 End If
 

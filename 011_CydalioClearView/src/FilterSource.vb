@@ -214,7 +214,7 @@ Partial Public Class FilterSource
                         For Each MyPivotFilter As PivotFilter In MyFilters
 
                             If MyPivotFilter.IsUserDefined Then Continue For
-                            If Not CType(MyPivotFilter.Hierarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.UserHierarchy Then Continue For
+                            If Not CType(MyPivotFilter.Heirarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.UserHierarchy Then Continue For
 
                             With Me.Rows
                                 .Count = .Count + 1
@@ -277,7 +277,7 @@ Partial Public Class FilterSource
                         For Each MyPivotFilter As PivotFilter In MyFilters
 
                             If MyPivotFilter.IsUserDefined Then Continue For
-                            If Not CType(MyPivotFilter.Hierarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.AttributeHierarchy Then Continue For
+                            If Not CType(MyPivotFilter.Heirarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.AttributeHierarchy Then Continue For
 
                             With Me.Rows
                                 .Count = .Count + 1
@@ -340,7 +340,7 @@ Partial Public Class FilterSource
                         For Each MyPivotFilter As PivotFilter In MyFilters
 
                             If MyPivotFilter.IsUserDefined Then Continue For
-                            If Not CType(MyPivotFilter.Hierarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.ParentChildHierarchy Then Continue For
+                            If Not CType(MyPivotFilter.Heirarchy, Hierarchy).HierarchyOrigin = HierarchyOriginEnum.ParentChildHierarchy Then Continue For
 
                             With Me.Rows
                                 .Count = .Count + 1
@@ -406,7 +406,7 @@ Partial Public Class FilterSource
                             For Each MyPivotFilter As PivotFilter In MyFilters
 
                                 If MyPivotFilter.IsUserDefined Then Continue For
-                                If Not MyClauses.Contains(CType(MyPivotFilter.Hierarchy, Hierarchy).UniqueName) Then Continue For
+                                If Not MyClauses.Contains(CType(MyPivotFilter.Heirarchy, Hierarchy).UniqueName) Then Continue For
 
                                 With Me.Rows
                                     .Count = .Count + 1
@@ -778,7 +778,7 @@ Partial Public Class FilterSource
                 Dim IsMember As Boolean
                 Dim MyPivotFilter As PivotFilter = CType(MyObject, PivotFilter)
 
-                MyHierarchy = CType(CType(MyObject, PivotFilter).Hierarchy, Hierarchy)
+                MyHierarchy = CType(CType(MyObject, PivotFilter).Heirarchy, Hierarchy)
 
                 If Not MyPivotFilter Is Nothing AndAlso Not MyPivotFilter.Tag Is Nothing Then
                     IsMember = (MyPivotFilter.Tag.GetType Is GetType(Member))
@@ -1142,7 +1142,7 @@ Partial Public Class FilterSource
                     MyRectangle2 = New RectangleF(MyRectangle.Left, MyVScrollPosition, MyRectangle.Width, CSng(MyRectangle.Height / 2))
 
                     Using MyBrush As New SolidBrush(MyStyle.ForeColor)
-                        e.Graphics.DrawString(CType(CType(MyObject, PivotFilter).Hierarchy, Hierarchy).Caption, MyFont, MyBrush, MyRectangle2, MyFormatString)
+                        e.Graphics.DrawString(CType(CType(MyObject, PivotFilter).Heirarchy, Hierarchy).Caption, MyFont, MyBrush, MyRectangle2, MyFormatString)
                     End Using
 
                     'The filter caption in the lower half
@@ -1280,7 +1280,7 @@ Partial Public Class FilterSource
         MyBody = MyBody & "<table>"
 
         MyText = Replace(MyText, "@PropertyName", "Hierarchy")
-        MyText = Replace(MyText, "@PropertyValue", CType(MyMember.Hierarchy, Hierarchy).Caption)
+        MyText = Replace(MyText, "@PropertyValue", CType(MyMember.Heirarchy, Hierarchy).Caption)
 
         MyBody = MyBody & MyText
 

@@ -99,7 +99,7 @@ Partial Public Class FormChangeDataSource
         ' loop below.
         SolutionFolder.Add(CType(MyParentNode.Tag, Solution).Reports)
       Case (MyParentNode.Tag.GetType Is GetType(SolutionFolder))
-        SolutionFolder = CType(CType(MyParentNode.Tag, SolutionFolder).Folders, SolutionFolders)
+        SolutionFolder = CType(CType(MyParentNode.Tag, SolutionFolder).SolutionFolders, SolutionFolders)
     End Select
 
     If SolutionFolder Is Nothing Then Exit Sub

@@ -39,7 +39,7 @@ Partial Public Class Graph3DStyleSource
                 mvarGraph = CType(Me.Caller, PivotGraph3D)
                 mvarBoolean = mvarGraph Is Nothing
                 If mvarBoolean = True Then Exit Try
-                btnBackColor1.BackColor = mvarGraph.Chart.ChartArea.BackColor
+                btnBackColor1.BackColor = mvarGraph.Chart3D.ChartArea.BackColor
             Else
                 txtFont.Enabled = True
                 btnBorderColor.Enabled = True
@@ -192,7 +192,7 @@ Partial Public Class Graph3DStyleSource
                 mvarGraph = CType(Me.Caller, PivotGraph3D)
                 mvarBoolean = mvarGraph Is Nothing
                 If mvarBoolean = True Then Exit Sub
-                mvarGraph.Chart.ChartArea.BackColor = Me.ColorDialog1.Color
+                mvarGraph.Chart3D.ChartArea.BackColor = Me.ColorDialog1.Color
             Else
                 Me.Style.BackColor = Me.ColorDialog1.Color
             End If

@@ -31,7 +31,7 @@ Partial Public Class Graph3DStyleSource
             If ApplyToGraph Then
                 Styles = CType(Me.PivotGraph3D, Cydalio.Win.OLAP.PivotGraph3D)
                 If Styles Is Nothing Then Exit Sub
-                Styles.Chart.ChartArea.ForeColor = Me.ColorDialog1.Color
+                Styles.Chart3D.ChartArea.ForeColor = Me.ColorDialog1.Color
             Else
                 Me.Style.ForeColor = Me.ColorDialog1.Color
             End If

@@ -119,7 +119,7 @@ Partial Public Class PowerDAXEditor
             ReportSheetTypes = New ReportSheetTypes
             ReportSheetType = New ReportSheetType("Sheet 1", mvarSolutionFile.Solution)
             ReportGroupType = New ReportGroupType("Group 1")
-            ReportPanelType = New ReportPanelType(QueryTypeEnum.DAX, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
+            ReportPanelType = New ReportPanelType(QueryTypeEnum.DAXQuery, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
             ReportGroupType.ReportPanelTypes.Add(ReportPanelType)
             ReportSheetType.ReportGroupTypes.Add(ReportGroupType)
             ReportSheetTypes.Add(ReportSheetType)
@@ -142,7 +142,7 @@ Partial Public Class PowerDAXEditor
                             ' The untrimmed editor text is stored; trimming is used only for the
                             ' emptiness check.
                             DAXQuery.DAXCommand = Me.DAXEditor.Text
-                            DAXQuery.SolutionFile.Save()
+                            DAXQuery.SolutionFile.SaveDocument()
                         End If
                     End If
                 End If
@@ -205,7 +205,7 @@ Partial Public Class PowerDAXEditor
                 ReportSheetTypes = New ReportSheetTypes
                 ReportSheetType = New ReportSheetType("Sheet 1", mvarSolutionFile.Solution)
                 ReportGroupType = New ReportGroupType("Group 1")
-                ReportPanelType = New ReportPanelType(QueryTypeEnum.DAX, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
+                ReportPanelType = New ReportPanelType(QueryTypeEnum.DAXQuery, Me.PowerPanel, "Panel 1", QueryUsageMode.Normal)
                 ReportGroupType.ReportPanelTypes.Add(ReportPanelType)
                 ReportSheetType.ReportGroupTypes.Add(ReportGroupType)
                 ReportSheetTypes.Add(ReportSheetType)
@@ -220,7 +220,7 @@ Partial Public Class PowerDAXEditor
                             If ReportPanel.Query IsNot Nothing AndAlso ReportPanel.Query.GetType Is GetType(DAXQuery) Then
                                 DAXQuery = CType(ReportPanel.Query, DAXQuery)
                                 DAXQuery.DAXCommand = Me.DAXEditor.Text
-                                DAXQuery.SolutionFile.Save()
+                                DAXQuery.SolutionFile.SaveDocument()
                             End If
                         End If
                     End If

@@ -569,7 +569,7 @@ Partial Class PowerDAXEditor
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.PositionTop = False
         Me.TabCubeObjects.RaisedTabs = True
-        Me.TabCubeObjects.SelectedIndex = 0
+        Me.TabCubeObjects.SelectedPageIndex = 0
         Me.TabCubeObjects.SelectedTab = Me.PageDimensions
         Me.TabCubeObjects.ShrinkPagesToFit = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 473)

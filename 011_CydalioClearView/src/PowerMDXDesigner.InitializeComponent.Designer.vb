@@ -619,7 +619,7 @@ Partial Class PowerMDXDesigner
         Me.TabCubeObjects.TabPages.Add(Me.PageMeasures)
         Me.TabCubeObjects.TabPages.Add(Me.PageSets)
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TabCubeObjects.SelectedIndex = 0
+        Me.TabCubeObjects.SelectedPageIndex = 0
         Me.TabCubeObjects.Name = "TabCubeObjects"
         '
         'PageDimensions

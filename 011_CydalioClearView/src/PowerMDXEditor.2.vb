@@ -591,7 +591,7 @@ Partial Public Class PowerMDXEditor
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.Multiline = False
         Me.TabCubeObjects.RoundedTabs = True
-        Me.TabCubeObjects.SelectedIndex = 0
+        Me.TabCubeObjects.SelectedPageIndex = 0
         Me.TabCubeObjects.SelectedTab = Me.PageDimensions
         Me.TabCubeObjects.ShowSuperHeader = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 474)

@@ -38,7 +38,7 @@ Partial Public Class PowerMDXEditor
         Dim IsValid As Boolean = False
 
         '-- Verify the MDX statement against the cube.
-        IsValid = MDXData.Axes.Count > 0
+        IsValid = MDXData.PivotAxes.Count > 0
         ' The MDX counts as valid only if it yields at least one axis, a non-empty expression and
         ' a cube name.
         IsValid = IsValid AndAlso Not String.IsNullOrEmpty(MDXData.MDXExpression)
@@ -108,7 +108,7 @@ Partial Public Class PowerMDXEditor
 
                                 ' The save goes through the query's own SolutionFile, not through
                                 ' mvarSolutionFile directly.
-                                Query.SolutionFile.Save()
+                                Query.SolutionFile.SaveDocument()
 
                             End If 'If RepPanel.Query IsNot Nothing
 

@@ -208,7 +208,7 @@ Partial Public Class PowerPanels
 
         ' At least two axes and at least one position on axis 1 are required; otherwise every
         ' button stays disabled.
-        If PivotView.Axes.Count > 1 AndAlso PivotView.Axes(1).Positions.Count > 0 Then
+        If PivotView.PivotAxes.Count > 1 AndAlso PivotView.PivotAxes(1).Positions.Count > 0 Then
 
             ' None enables all eight buttons. Columns always enables top and bottom, and adds left
             ' and right only when axis 0 has more than one position. Rows mirrors this using axis

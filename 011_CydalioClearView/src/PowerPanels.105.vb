@@ -121,7 +121,7 @@ Partial Public Class PowerPanels
                     ' With measures on rows, a Left/Right series named "[Measures]" is skipped,
                     ' and a Top/Bottom series must name a hierarchy in the pivot. With measures on
                     ' columns the two rules swap sides.
-                    If Me.PivotTable.MeasuresAxis = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasureAxis = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
                         Select Case MyItem.Position
                             Case Cydalio.Win.OLAP.SparklinePosition.Left, Cydalio.Win.OLAP.SparklinePosition.Right
                                 ' String.Equals here is ordinal and case-sensitive, so

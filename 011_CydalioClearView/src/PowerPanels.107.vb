@@ -44,13 +44,13 @@ Partial Public Class PowerPanels
 		RTBSparklineDataBehaviour.Pressed = (MySparklineInfo.Position = SparklinePosition.DataBehaviour)
 		RTBSparklineDataTrend.Pressed = (MySparklineInfo.Position = SparklinePosition.DataTrend)
 
-		RTBSparklineTypeLine.Pressed = (MySparklineInfo.SparklineType = SparklineType.Line)
-		RTBSparklineTypeColumn.Pressed = (MySparklineInfo.SparklineType = SparklineType.Column)
-		RTBSparklineTypeWinloss.Pressed = (MySparklineInfo.SparklineType = SparklineType.WinLoss)
-		RTBSparklineTypeArea.Pressed = (MySparklineInfo.SparklineType = SparklineType.Area)
-		RTBSparklineTypeScatter.Pressed = (MySparklineInfo.SparklineType = SparklineType.Scatter)
-		RTBSparklineTypeTrendLine.Pressed = (MySparklineInfo.SparklineType = SparklineType.TrendLine)
-		RTBSparklineTypeTrendColumn.Pressed = (MySparklineInfo.SparklineType = SparklineType.TrendColumn)
+		RTBSparklineTypeLine.Pressed = (MySparklineInfo.Type = SparklineType.Line)
+		RTBSparklineTypeColumn.Pressed = (MySparklineInfo.Type = SparklineType.Column)
+		RTBSparklineTypeWinloss.Pressed = (MySparklineInfo.Type = SparklineType.WinLoss)
+		RTBSparklineTypeArea.Pressed = (MySparklineInfo.Type = SparklineType.Area)
+		RTBSparklineTypeScatter.Pressed = (MySparklineInfo.Type = SparklineType.Scatter)
+		RTBSparklineTypeTrendLine.Pressed = (MySparklineInfo.Type = SparklineType.TrendLine)
+		RTBSparklineTypeTrendColumn.Pressed = (MySparklineInfo.Type = SparklineType.TrendColumn)
 
 		RTBSparklineShowHigh.Checked = MySparklineInfo.ShowHigh
 		RTBSparklineShowLow.Checked = MySparklineInfo.ShowLow
@@ -62,7 +62,7 @@ Partial Public Class PowerPanels
 
 		' Markers only apply to the line kinds. The box still shows the stored value while
 		' disabled, so switching back to a line kind restores it.
-		RTBSparklineShowMarkers.Enabled = (MySparklineInfo.SparklineType = SparklineType.Line OrElse MySparklineInfo.SparklineType = SparklineType.TrendLine)
+		RTBSparklineShowMarkers.Enabled = (MySparklineInfo.Type = SparklineType.Line OrElse MySparklineInfo.Type = SparklineType.TrendLine)
 
 		' If no colour entry is selected, the method returns here and the picker keeps its
 		' previous colour. The toggles and check boxes above are already updated by then.

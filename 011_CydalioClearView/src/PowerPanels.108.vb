@@ -43,7 +43,7 @@ Partial Public Class PowerPanels
                     ' on rows, left/right series named under [Measures] are dropped and
                     ' top/bottom series must exist in the layout. Otherwise left/right series
                     ' must exist in the layout and top/bottom [Measures] series are dropped.
-                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasureAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
@@ -88,7 +88,7 @@ Partial Public Class PowerPanels
                     If Me.PivotTable Is Nothing Then Continue For
                     If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasureAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
@@ -125,7 +125,7 @@ Partial Public Class PowerPanels
                     If Me.PivotTable Is Nothing Then Continue For
                     If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasureAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
@@ -162,7 +162,7 @@ Partial Public Class PowerPanels
                     If Me.PivotTable Is Nothing Then Continue For
                     If Me.PivotTable.Layout Is Nothing Then Continue For
 
-                    If Me.PivotTable.MeasuresAxis = PivotAxisIndex.Rows Then
+                    If Me.PivotTable.MeasureAxis = PivotAxisIndex.Rows Then
                         Select Case MySparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If MySparkline.UniqueName.StartsWith("[Measures]") Then Continue For
@@ -242,19 +242,19 @@ Partial Public Class PowerPanels
             Select Case True
                 'Type Of Sparklines
                 Case MySender Is RTBSparklineTypeLine
-                    SelectedSparkline.SparklineType = SparklineType.Line
+                    SelectedSparkline.Type = SparklineType.Line
                 Case MySender Is RTBSparklineTypeColumn
-                    SelectedSparkline.SparklineType = SparklineType.Column
+                    SelectedSparkline.Type = SparklineType.Column
                 Case MySender Is RTBSparklineTypeWinloss
-                    SelectedSparkline.SparklineType = SparklineType.WinLoss
+                    SelectedSparkline.Type = SparklineType.WinLoss
                 Case MySender Is RTBSparklineTypeArea
-                    SelectedSparkline.SparklineType = SparklineType.Area
+                    SelectedSparkline.Type = SparklineType.Area
                 Case MySender Is RTBSparklineTypeScatter
-                    SelectedSparkline.SparklineType = SparklineType.ScatterMarkers
+                    SelectedSparkline.Type = SparklineType.ScatterMarkers
                 Case MySender Is RTBSparklineTypeTrendLine
-                    SelectedSparkline.SparklineType = SparklineType.TrendLine
+                    SelectedSparkline.Type = SparklineType.TrendLine
                 Case MySender Is RTBSparklineTypeTrendColumn
-                    SelectedSparkline.SparklineType = SparklineType.TrendColumn
+                    SelectedSparkline.Type = SparklineType.TrendColumn
 
                 'Marker Options
                 Case MySender Is RTBSparklineShowHigh

@@ -166,7 +166,7 @@ Partial Public Class PowerPanels
     ' A measure with no distribution is not re-edited, but the panel is still updated.
     If MyDistributionMeasure.HasDistribution Then
       ' False is passed as the run argument, so editing does not start a new run from here.
-      ChangePivotDistordataRun(MyDistributionMeasure.UniqueName, False)
+      ChangePivotDistordataRun(MyDistributionMeasure.Name, False)
     End If
 
     UpdateDistribution()

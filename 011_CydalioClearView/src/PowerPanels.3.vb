@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
 		Exception.AveExcludeException = False
 		' ExceptionType starts as None, so a sender that matches none of the ten buttons
 		' leaves it None and the check after the chain returns without creating anything.
-		Exception.ExceptionType = PivotExceptionConnector.None
+		Exception.ExceptionType = PivotExceptionConnector.PEC_None
 		Exception.HighFont = Me.DV.Font
 		Exception.HighBackColor = Color.LightGreen
 		Exception.HighForeColor = Color.Black
@@ -69,7 +69,7 @@ Partial Public Class PowerPanels
 			Exception.ExceptionMeasureType = 0
 		End If
 
-		If Exception.ExceptionType = PivotExceptionConnector.None Then Return
+		If Exception.ExceptionType = PivotExceptionConnector.PEC_None Then Return
 		Me.DV.TableOperation(PivotTableOperations.CreateException, Exception)
 	End Sub
 

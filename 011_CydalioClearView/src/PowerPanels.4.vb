@@ -83,9 +83,9 @@ Partial Public Class PowerPanels
 
         ' Each exception gets three buttons, one per menu, all tagged with the same exception
         ' object and named after it.
-        If Not MyPivotMeasure.PivotException Is Nothing AndAlso MyPivotMeasure.PivotException.Count > 0 Then
+        If Not MyPivotMeasure.PivotExceptions Is Nothing AndAlso MyPivotMeasure.PivotExceptions.Count > 0 Then
 
-            For Each MyPivotException In MyPivotMeasure.PivotException
+            For Each MyPivotException In MyPivotMeasure.PivotExceptions
 
                 MyEditButton = New C1.Win.C1Ribbon.RibbonButton
                 MyRemoveButton = New C1.Win.C1Ribbon.RibbonButton
@@ -128,13 +128,13 @@ Partial Public Class PowerPanels
 
             If Not RBDataBarsNone Is Nothing Then
 
-                RBDataBarsNone.Checked = (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.None)
+                RBDataBarsNone.Checked = (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.ISA_None)
 
             End If
 
             If Not RBDataBarsSeries Is Nothing Then
 
-                RBDataBarsSeries.Checked = (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Series)
+                RBDataBarsSeries.Checked = (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.ISA_Series)
 
             End If
 
@@ -146,8 +146,8 @@ Partial Public Class PowerPanels
 
             ' The colour pickers are usable only while data bars apply to a series or a
             ' dimension, not when set to None.
-            RCBDataBarsLineColor.Enabled = ((MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Series) OrElse (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Dimension))
-            RCBDataBarsFillColor.Enabled = ((MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Series) OrElse (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Dimension))
+            RCBDataBarsLineColor.Enabled = ((MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.ISA_Series) OrElse (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Dimension))
+            RCBDataBarsFillColor.Enabled = ((MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.ISA_Series) OrElse (MyPivotMeasure.ConditionalFormatDataBar.Applies = IconSetAppliesEnum.Dimension))
 
         End If
 
@@ -158,14 +158,14 @@ Partial Public Class PowerPanels
                 RBIconSetsNone.Enabled = MyPivotMeasure.AllowIconSets
                 ' Checked is tied to Enabled, so when icon sets are not allowed no option
                 ' appears selected.
-                RBIconSetsNone.Checked = RBIconSetsNone.Enabled AndAlso MyPivotMeasure.ConditionalFormatIcon.Applies = IconSetAppliesEnum.None
+                RBIconSetsNone.Checked = RBIconSetsNone.Enabled AndAlso MyPivotMeasure.ConditionalFormatIcon.Applies = IconSetAppliesEnum.ISA_None
 
             End If
 
             If Not RBIconSetsSeries Is Nothing Then
 
                 RBIconSetsSeries.Enabled = MyPivotMeasure.AllowIconSets
-                RBIconSetsSeries.Checked = RBIconSetsSeries.Enabled AndAlso MyPivotMeasure.ConditionalFormatIcon.Applies = IconSetAppliesEnum.Series
+                RBIconSetsSeries.Checked = RBIconSetsSeries.Enabled AndAlso MyPivotMeasure.ConditionalFormatIcon.Applies = IconSetAppliesEnum.ISA_Series
 
             End If
 

@@ -288,7 +288,7 @@ Partial Public Class PowerPanels
 
                         measureGraph = New PivotGraphQuery
                         measureGraph.Caption = measure.Caption
-                        measureGraph.UniqueName = measure.UniqueName
+                        measureGraph.UniqueName = measure.Name
                         measureGraph.PanelID = panel.ID
                         ' A single-measure query carries that measure in Tag. The all-measures
                         ' query below carries the whole collection instead, with an empty Caption
@@ -330,7 +330,7 @@ Partial Public Class PowerPanels
 
                         measureGraph3D = New PivotGraph3DQuery
                         measureGraph3D.Caption = measure3D.Caption
-                        measureGraph3D.UniqueName = measure3D.UniqueName
+                        measureGraph3D.UniqueName = measure3D.Name
                         measureGraph3D.PanelID = panel.ID
                         measureGraph3D.Tag = measure3D
 

@@ -88,9 +88,9 @@ Partial Public Class PowerPanels
             Select Case True
                 Case MyHierarchy.Hierarchy.IsMeasureHierarchy
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(54)
-                Case MyHierarchy.Hierarchy.IsTime
+                Case MyHierarchy.Hierarchy.IsTimeHierarchy
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(51)
-                Case MyHierarchy.Hierarchy.IsParentChild
+                Case MyHierarchy.Hierarchy.IsParentChildHierarchy
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(52)
                 Case Else
                     MySplitButtonSubcube.LargeImage = Me.ImageList32.Images(53)

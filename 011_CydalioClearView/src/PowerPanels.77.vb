@@ -28,12 +28,12 @@ Partial Public Class PowerPanels
         Dim pivotData As PivotData = MyPivotTable.PivotData
         Dim builder As ParserBuilder = MyPivotTable.ParserBuilder
 
-        If pivotData.Axes Is Nothing Then Return
-        If pivotData.Axes.Count <= 0 Then Return
+        If pivotData.PivotAxes Is Nothing Then Return
+        If pivotData.PivotAxes.Count <= 0 Then Return
 
-        If pivotData.Axes(0).Hierarchies.Count > 0 Then
-            Dim columnCount As Integer = pivotData.Axes(0).Hierarchies.Count
-            For Each columnHierarchy As PivotHierarchy In pivotData.Axes(0).Hierarchies
+        If pivotData.PivotAxes(0).Hierarchies.Count > 0 Then
+            Dim columnCount As Integer = pivotData.PivotAxes(0).Hierarchies.Count
+            For Each columnHierarchy As PivotHierarchy In pivotData.PivotAxes(0).Hierarchies
                 ' Only a column axis holding more than one hierarchy passes Columns; a single
                 ' column hierarchy passes None.
                 If columnCount > 1 Then
@@ -45,9 +45,9 @@ Partial Public Class PowerPanels
         End If
 
         ' A second axis is optional; without it no row buttons are created.
-        If pivotData.Axes.Count > 1 AndAlso pivotData.Axes(1).Hierarchies.Count > 0 Then
-            Dim rowCount As Integer = pivotData.Axes(1).Hierarchies.Count
-            For Each rowHierarchy As PivotHierarchy In pivotData.Axes(1).Hierarchies
+        If pivotData.PivotAxes.Count > 1 AndAlso pivotData.PivotAxes(1).Hierarchies.Count > 0 Then
+            Dim rowCount As Integer = pivotData.PivotAxes(1).Hierarchies.Count
+            For Each rowHierarchy As PivotHierarchy In pivotData.PivotAxes(1).Hierarchies
                 RibbonGroupRows.Items.Add(CreateDimensionButton(rowHierarchy, PivotAxisIndex.Rows, rowCount, builder))
             Next
         End If
@@ -55,7 +55,7 @@ Partial Public Class PowerPanels
         ' Measures entries are added only to a group that already has items. Auto and the
         ' opposite axis always add them.
         If RibbonGroupRows.Items.Count > 0 Then
-            Select Case MyPivotTable.MeasuresAxis
+            Select Case MyPivotTable.MeasureAxis
                 Case PivotAxisIndex.Auto
                     RibbonGroupRows.Items.Add(New RibbonSeparator())
                     RibbonGroupRows.Items.Add(CreateRowMeasuresButton(builder.RowMeasures))
@@ -73,7 +73,7 @@ Partial Public Class PowerPanels
         End If
 
         If RibbonGroupColumns.Items.Count > 0 Then
-            Select Case MyPivotTable.MeasuresAxis
+            Select Case MyPivotTable.MeasureAxis
                 Case PivotAxisIndex.Auto
                     RibbonGroupColumns.Items.Add(New RibbonSeparator())
                     RibbonGroupColumns.Items.Add(CreateColumnMeasuresButton(builder.ColumnMeasures))

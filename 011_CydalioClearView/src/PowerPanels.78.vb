@@ -120,9 +120,9 @@ Partial Public Class PowerPanels
         Select Case True
             Case MyPivotHierarchy.Hierarchy.IsMeasureHierarchy
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(54)
-            Case MyPivotHierarchy.Hierarchy.IsTime
+            Case MyPivotHierarchy.Hierarchy.IsTimeHierarchy
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(51)
-            Case MyPivotHierarchy.Hierarchy.IsParentChild
+            Case MyPivotHierarchy.Hierarchy.IsParentChildHierarchy
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(52)
             Case Else
                 NewRibbonSplitButton.LargeImage = Me.ImageList32.Images(53)

@@ -90,9 +90,9 @@ Partial Public Class PowerPanels
                                     Select Case True
                                         Case hierarchy.IsMeasureHierarchy
                                             button.SmallImage = Me.SmallImages.Images(54)
-                                        Case hierarchy.IsTime
+                                        Case hierarchy.IsTimeHierarchy
                                             button.SmallImage = Me.SmallImages.Images(51)
-                                        Case hierarchy.IsParentChild
+                                        Case hierarchy.IsParentChildHierarchy
                                             button.SmallImage = Me.SmallImages.Images(52)
                                         Case Else
                                             button.SmallImage = Me.SmallImages.Images(53)
@@ -161,7 +161,7 @@ Partial Public Class PowerPanels
                                 organizeButton.ToolTip = "Organize Measures"
                                 ' A filter whose Hierarchy is Nothing throws here, which ends the
                                 ' rest of the rebuild.
-                                If Not filter.Hierarchy.IsMeasures Then
+                                If Not filter.Heirarchy.IsMeasures Then
                                     organizeButton.ToolTip = "Organize Members"
                                 End If
                                 ' The filter is stored in Tag, and no Click handler is attached to

@@ -186,7 +186,7 @@ Partial Public Class PowerPanels
         If Not RSBSegSelectedMeasure.Tag.GetType() Is GetType(PivotMeasure) Then Exit Sub
 
         'same measure already selected
-        If String.Equals(CType(RSBSegSelectedMeasure.Tag, PivotMeasure).UniqueName, MyMeasure.UniqueName) Then Exit Sub
+        If String.Equals(CType(RSBSegSelectedMeasure.Tag, PivotMeasure).Name, MyMeasure.Name) Then Exit Sub
 
         ' Measures that are not segmentations are ignored and leave the selection unchanged.
         If MyMeasure.IsSegmentation Then

@@ -139,7 +139,7 @@ Partial Public Class PowerPanels
                     Select Case True
                         Case hierarchy.IsMeasureHierarchy
                             btn.SmallImage = ImageListHierarchy.Images(54)
-                        Case hierarchy.IsParentChild
+                        Case hierarchy.IsParentChildHierarchy
                             btn.SmallImage = ImageListHierarchy.Images(51)
                         Case hierarchy.IsUserDefined
                             btn.SmallImage = ImageListHierarchy.Images(52)

@@ -314,19 +314,19 @@ Partial Public Class PowerPanels
 
 		' Groups are added to the sheet in order 1 to 4, which fixes their display order. Groups
 		' with no panels are dropped so the sheet holds only populated groups.
-		If aReportGroup1.PanelTypes.Count > 0 Then
+		If aReportGroup1.ReportPanelTypes.Count > 0 Then
 			aReportSheetType.ReportGroupTypes.Add(aReportGroup1)
 		End If
 
-		If aReportGroup2.PanelTypes.Count > 0 Then
+		If aReportGroup2.ReportPanelTypes.Count > 0 Then
 			aReportSheetType.ReportGroupTypes.Add(aReportGroup2)
 		End If
 
-		If aReportGroup3.PanelTypes.Count > 0 Then
+		If aReportGroup3.ReportPanelTypes.Count > 0 Then
 			aReportSheetType.ReportGroupTypes.Add(aReportGroup3)
 		End If
 
-		If aReportGroup4.PanelTypes.Count > 0 Then
+		If aReportGroup4.ReportPanelTypes.Count > 0 Then
 			aReportSheetType.ReportGroupTypes.Add(aReportGroup4)
 		End If
 

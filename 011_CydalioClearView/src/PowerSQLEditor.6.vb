@@ -206,7 +206,7 @@ Partial Public Class PowerSQLEditor
                         End If
 
                         query.SqlCommand = TextBoxSQL.Text
-                        query.SolutionFile.Save()
+                        query.SolutionFile.SaveDocument()
                     End If
                 End If
             End If

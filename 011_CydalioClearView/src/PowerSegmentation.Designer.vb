@@ -249,7 +249,7 @@ Partial Class PowerSegmentation
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.Rounded = False
         Me.TabCubeObjects.ScrollButtonsVisible = True
-        Me.TabCubeObjects.SelectedIndex = 0
+        Me.TabCubeObjects.SelectedPageIndex = 0
         Me.TabCubeObjects.SelectedTab = Me.PageDimensions
         Me.TabCubeObjects.ShowToolTips = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 498)

@@ -196,7 +196,7 @@ Partial Public Class PowerWindow
 
         '--------------------------------------------------------------------
         'Distribution ranges
-        distribution.DistributionRanges.Clear()
+        distribution.Ranges.Clear()
 
         If distribution.DistributionArray IsNot Nothing AndAlso distribution.DistributionArray.Length > 0 Then
             Dim rangeIndex As Integer = 0
@@ -212,13 +212,13 @@ Partial Public Class PowerWindow
                 range.Visible = True
                 range.Selected = False
                 range.Cells.Clear()
-                distribution.DistributionRanges.Add(range)
+                distribution.Ranges.Add(range)
                 rangeIndex += 1
             Next
         End If
 
         ' The view is refreshed only when at least one range was built.
-        If distribution.DistributionRanges.Count > 0 Then
+        If distribution.Ranges.Count > 0 Then
             RefreshDistribution(Nothing, EventArgs.Empty)
         End If
     End Sub

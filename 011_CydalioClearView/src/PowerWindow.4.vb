@@ -47,7 +47,7 @@ Partial Public Class PowerWindow
         If Me.PivotTable Is Nothing Then
             Return
         End If
-        Me.PivotTable.DoOperation(PivotTableOperations.ShowNewException, RBExplorerPivotMain.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.ShowNewException, RBExplorerPivotMain.Tag)
     End Sub
 
     ''' <summary>
@@ -74,7 +74,7 @@ Partial Public Class PowerWindow
         Exception.ValueIsPercent = False
         ' Connector starts as None so a sender matching none of the buttons below leaves it
         ' unchanged and the sub returns without showing anything.
-        Exception.Connector = PivotExceptionConnector.None
+        Exception.Connector = PivotExceptionConnector.PEC_None
 
         ' Select Case True runs only the first case whose reference check matches, so each ribbon
         ' button maps to exactly one connector and value.
@@ -113,10 +113,10 @@ Partial Public Class PowerWindow
                 Exception.Value = 0
         End Select
 
-        If Exception.Connector = PivotExceptionConnector.None Then
+        If Exception.Connector = PivotExceptionConnector.PEC_None Then
             Return
         End If
-        Me.PivotTable.DoOperation(PivotTableOperations.ShowNewException, Exception)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.ShowNewException, Exception)
     End Sub
 
     Private Sub OnEditException(ByVal MySender As Object, ByVal e As EventArgs)
@@ -139,7 +139,7 @@ Partial Public Class PowerWindow
         ' QEditException instead.
         Select Case True
             Case RB.Tag.GetType Is GetType(PivotException)
-                Me.PivotTable.DoOperation(PivotTableOperations.EditException, RB.Tag)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.EditException, RB.Tag)
             Case RB.Tag.GetType Is GetType(PivotMeasure)
                 Me.QEditException(CType(RB.Tag, PivotMeasure))
         End Select
@@ -164,9 +164,9 @@ Partial Public Class PowerWindow
         ' either an exception or a measure.
         Select Case True
             Case RB.Tag.GetType Is GetType(PivotException)
-                Me.PivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.DeleteException, RB.Tag)
             Case RB.Tag.GetType Is GetType(PivotMeasure)
-                Me.PivotTable.DoOperation(PivotTableOperations.DeleteException, RB.Tag)
+                Me.PivotTable.DoThisOperation(PivotTableOperations.DeleteException, RB.Tag)
         End Select
     End Sub
 

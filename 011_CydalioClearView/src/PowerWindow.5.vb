@@ -186,20 +186,20 @@ Partial Public Class PowerWindow
             ' AppliesTo holds a single value, so at most one of None, Series or Set is shown
             ' pressed.
             If Me.RBDataBarsNone IsNot Nothing Then
-                Me.RBDataBarsNone.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.None)
+                Me.RBDataBarsNone.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.ISA_None)
             End If
 
             If Me.RBDataBarsSeries IsNot Nothing Then
-                Me.RBDataBarsSeries.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.Series)
+                Me.RBDataBarsSeries.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.ISA_Series)
             End If
 
             If Me.RBDataBarsSet IsNot Nothing Then
-                Me.RBDataBarsSet.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.[Set])
+                Me.RBDataBarsSet.Pressed = (MyPivotMeasure.DataBar.AppliesTo = IconISA_SetAppliesEnum.[Set])
             End If
 
             ' Line and fill colours only apply when bars are drawn, which means Series or Set.
-            Me.RCBDataBarsLineColor.Enabled = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.Series OrElse MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.[Set])
-            Me.RCBDataBarsFillColor.Enabled = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.Series OrElse MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.[Set])
+            Me.RCBDataBarsLineColor.Enabled = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.ISA_Series OrElse MyPivotMeasure.DataBar.AppliesTo = IconISA_SetAppliesEnum.[Set])
+            Me.RCBDataBarsFillColor.Enabled = (MyPivotMeasure.DataBar.AppliesTo = IconSetAppliesEnum.ISA_Series OrElse MyPivotMeasure.DataBar.AppliesTo = IconISA_SetAppliesEnum.[Set])
 
         End If
 
@@ -210,17 +210,17 @@ Partial Public Class PowerWindow
             ' AppliesTo holds.
             If Me.RBIconSetsNone IsNot Nothing Then
                 Me.RBIconSetsNone.Enabled = MyPivotMeasure.IconSetsAllowed
-                Me.RBIconSetsNone.Pressed = Me.RBIconSetsNone.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconSetAppliesEnum.None
+                Me.RBIconSetsNone.Pressed = Me.RBIconSetsNone.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconSetAppliesEnum.ISA_None
             End If
 
             If Me.RBIconSetsSeries IsNot Nothing Then
                 Me.RBIconSetsSeries.Enabled = MyPivotMeasure.IconSetsAllowed
-                Me.RBIconSetsSeries.Pressed = Me.RBIconSetsSeries.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconSetAppliesEnum.Series
+                Me.RBIconSetsSeries.Pressed = Me.RBIconSetsSeries.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconSetAppliesEnum.ISA_Series
             End If
 
             If Me.RBIconSetsSet IsNot Nothing Then
                 Me.RBIconSetsSet.Enabled = MyPivotMeasure.IconSetsAllowed
-                Me.RBIconSetsSet.Pressed = Me.RBIconSetsSet.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconSetAppliesEnum.[Set]
+                Me.RBIconSetsSet.Pressed = Me.RBIconSetsSet.Enabled AndAlso MyPivotMeasure.IconSet.AppliesTo = IconISA_SetAppliesEnum.[Set]
             End If
 
             If Me.RBIconSetsView IsNot Nothing Then

@@ -216,7 +216,7 @@ Partial Public Class PowerWindow
                             gmi.Image = Me.ImageList16.Images(77)
                             Dim gq As New PivotGraphQuery
                             gq.Caption = m.Caption
-                            gq.UniqueName = m.UniqueName
+                            gq.UniqueName = m.Name
                             gq.PanelID = panel.ID
                             gq.Tag = m
                             gmi.Tag = gq
@@ -252,7 +252,7 @@ Partial Public Class PowerWindow
                             ' from the 2D one.
                             Dim cg_query As New PivotGraph3DQuery
                             cg_query.Caption = m.Caption
-                            cg_query.UniqueName = m.UniqueName
+                            cg_query.UniqueName = m.Name
                             cg_query.PanelID = panel.ID
                             cg_query.Tag = m
                             cg_mi.Tag = cg_query

@@ -59,7 +59,7 @@ Partial Public Class PowerWindow
 
             MyMeasureQuery = New PivotGraphQuery
             MyMeasureQuery.Caption = MyMeasure.Name
-            MyMeasureQuery.UniqueName = MyMeasure.UniqueName
+            MyMeasureQuery.UniqueName = MyMeasure.Name
             MyMeasureQuery.PanelID = MyPanel.ID
             MyMeasureQuery.Tag = MyMeasure
             MyMeasureMenu.Tag = MyMeasureQuery
@@ -160,7 +160,7 @@ Partial Public Class PowerWindow
 
             MyMeasureQuery = New PivotGraph3DQuery
             MyMeasureQuery.Caption = MyMeasure.Name
-            MyMeasureQuery.UniqueName = MyMeasure.UniqueName
+            MyMeasureQuery.UniqueName = MyMeasure.Name
             MyMeasureQuery.PanelID = MyPanel.ID
             MyMeasureQuery.Tag = MyMeasure
             MyMeasureMenu.Tag = MyMeasureQuery

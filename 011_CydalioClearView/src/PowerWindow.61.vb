@@ -97,9 +97,9 @@ Partial Public Class PowerWindow
             Select Case True
                 Case MyHierarchy.Hierarchy.IsMeasureHierarchy
                     MyMenu.SmallImage = Me.HierarchyImages.Images(54)
-                Case MyHierarchy.Hierarchy.IsParentChild
+                Case MyHierarchy.Hierarchy.IsParentChildHierarchy
                     MyMenu.SmallImage = Me.HierarchyImages.Images(51)
-                Case MyHierarchy.Hierarchy.IsTime
+                Case MyHierarchy.Hierarchy.IsTimeHierarchy
                     MyMenu.SmallImage = Me.HierarchyImages.Images(52)
                 Case Else
                     MyMenu.SmallImage = Me.HierarchyImages.Images(53)

@@ -189,7 +189,7 @@ Partial Public Class PowerWindow
         If MyPivotTable.PivotData Is Nothing Then Exit Sub
         MyPivotData = MyPivotTable.PivotData
 
-        If MyPivotData.Axes.Count > 1 AndAlso MyPivotData.Axes(1).Fields.Count > 0 Then
+        If MyPivotData.PivotAxes.Count > 1 AndAlso MyPivotData.PivotAxes(1).Fields.Count > 0 Then
             ' None enables all eight buttons. Any value not listed leaves them all disabled.
             Select Case MyPivotTable.RowColAxisIndex
                 Case PivotAxisIndex.None

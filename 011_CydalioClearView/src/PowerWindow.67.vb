@@ -54,7 +54,7 @@ Partial Public Class PowerWindow
                 If NoofCollevels > 1 Then
                     ColumnsRibbonGroup.Items.Add(CreateDimensionButton(MyParentHierarchy, PivotAxisIndex.Columns, NoofCollevels, MyBuilder))
                 Else
-                    ColumnsRibbonGroup.Items.Add(CreateDimensionButton(MyParentHierarchy, PivotAxisIndex.Undefined, NoofCollevels, MyBuilder))
+                    ColumnsRibbonGroup.Items.Add(CreateDimensionButton(MyParentHierarchy, PivotAxisIndex.AxisIndexUndefined, NoofCollevels, MyBuilder))
                 End If
             Next
         End If
@@ -68,7 +68,7 @@ Partial Public Class PowerWindow
         ' The row axis button is added unless measures sit on rows and the group holds only one
         ' item. Column buttons follow the same rule with measures on columns.
         If RowsRibbonGroup.Items.Count > 0 Then
-            Select Case MyPivotTable.MeasuresAxis
+            Select Case MyPivotTable.MeasureAxis
                 Case PivotAxisIndex.None
                     RowsRibbonGroup.Items.Add(New RibbonSeparator)
                     RowsRibbonGroup.Items.Add(CreateRowAxisButton(MyBuilder.RowAxis))
@@ -83,7 +83,7 @@ Partial Public Class PowerWindow
             End Select
         End If
         If ColumnsRibbonGroup.Items.Count > 0 Then
-            Select Case MyPivotTable.MeasuresAxis
+            Select Case MyPivotTable.MeasureAxis
                 Case PivotAxisIndex.None
                     ColumnsRibbonGroup.Items.Add(New RibbonSeparator)
                     ColumnsRibbonGroup.Items.Add(CreateColumnAxisButton(MyBuilder.ColumnAxis))

@@ -48,7 +48,7 @@ Partial Public Class PowerWindow
                 MainSplitButton.LargeImage = Me.ImageList32.Images(54)
             Case MyPivotHierarchy.Hierarchy.IsAttributeHierarchy
                 MainSplitButton.LargeImage = Me.ImageList32.Images(51)
-            Case MyPivotHierarchy.Hierarchy.IsParentChild
+            Case MyPivotHierarchy.Hierarchy.IsParentChildHierarchy
                 MainSplitButton.LargeImage = Me.ImageList32.Images(52)
             Case Else
                 MainSplitButton.LargeImage = Me.ImageList32.Images(53)

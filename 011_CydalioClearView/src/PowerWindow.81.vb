@@ -89,9 +89,9 @@ Partial Public Class PowerWindow
                                     Select Case True
                                         Case dimension.IsMeasureHierarchy
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(54)
-                                        Case dimension.IsTime
+                                        Case dimension.IsTimeHierarchy
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(51)
-                                        Case dimension.IsParentChild
+                                        Case dimension.IsParentChildHierarchy
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(52)
                                         Case Else
                                             ribbonSegment.SmallImage = Me.ImageList16.Images(53)
@@ -162,7 +162,7 @@ Partial Public Class PowerWindow
                                 optionTimeFrame.ToolTip = "Organize Measures"
                                 ' The tooltip depends on whether the filter's hierarchy is the
                                 ' measures hierarchy.
-                                If Not segmentFilter.Hierarchy.IsMeasures Then
+                                If Not segmentFilter.Heirarchy.IsMeasures Then
                                     optionTimeFrame.ToolTip = "Organize Members"
                                 End If
                                 optionTimeFrame.Tag = segmentFilter

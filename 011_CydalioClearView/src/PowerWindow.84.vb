@@ -242,7 +242,7 @@ Partial Public Class PowerWindow
 
         ' Choosing the measure that is already selected does nothing. Measures are matched by
         ' UniqueName with a case-sensitive comparison.
-        If String.Equals(CType(RSBSegSelectedMeasure.Tag, PivotMeasure).UniqueName, myMeasure.UniqueName) Then
+        If String.Equals(CType(RSBSegSelectedMeasure.Tag, PivotMeasure).Name, myMeasure.Name) Then
             Exit Sub
         End If
 

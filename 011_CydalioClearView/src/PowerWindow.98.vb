@@ -195,7 +195,7 @@ Partial Public Class PowerWindow
 
                 For Each mySeriesSparkline As SparklineInfo In MySender.Sparklines
 
-                    If mySeriesSparkline.SparklinePosition <> MyPosition Then Continue For
+                    If mySeriesSparkline.Position <> MyPosition Then Continue For
 
                     ' With no selected table or no OLAP table, every sparkline is skipped and the
                     ' list stays empty.
@@ -206,7 +206,7 @@ Partial Public Class PowerWindow
                     'Don't add the series unless the series is measure and exists in the selected table
                     If Me.SelectedTable.GetMeasureAxis() = PivotAxisIndex.Row Then
 
-                        Select Case mySeriesSparkline.SparklinePosition
+                        Select Case mySeriesSparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If mySeriesSparkline.SeriesName.Contains("[Measures]") Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom
@@ -215,7 +215,7 @@ Partial Public Class PowerWindow
 
                     Else
 
-                        Select Case mySeriesSparkline.SparklinePosition
+                        Select Case mySeriesSparkline.Position
                             Case SparklinePosition.Left, SparklinePosition.Right
                                 If GetSeries(Me.SelectedTable.IOlapTable, mySeriesSparkline.SeriesName) Is Nothing Then Continue For
                             Case SparklinePosition.Top, SparklinePosition.Bottom

@@ -65,7 +65,7 @@ Partial Class PowerWindow
                 If Me.RSBSegSelectedMeasure.Items.Count > 0 Then
                     For Each _RibbonItem As C1.Win.C1Ribbon.RibbonItem In Me.RSBSegSelectedMeasure.Items
                         If _RibbonItem.Tag IsNot Nothing AndAlso _RibbonItem.Tag.GetType Is GetType(Olap.Data.PivotMeasure) Then
-                            If String.Equals(CType(_RibbonItem.Tag, Olap.Data.PivotMeasure).UniqueName.ToUpper, SelectedPivotMeasure.UniqueName.ToUpper) Then
+                            If String.Equals(CType(_RibbonItem.Tag, Olap.Data.PivotMeasure).Name.ToUpper, SelectedPivotMeasure.Name.ToUpper) Then
                                 FoundSegmentationMeasure = True
                                 Exit For
                             End If
@@ -116,7 +116,7 @@ Partial Class PowerWindow
                 If Me.RSBSegSelectedMeasure.Items.Count > 0 Then
                     For Each _RibbonItem As C1.Win.C1Ribbon.RibbonItem In Me.RSBSegSelectedMeasure.Items
                         If _RibbonItem.Tag IsNot Nothing AndAlso _RibbonItem.Tag.GetType Is GetType(Olap.Data.PivotMeasure) Then
-                            If String.Equals(CType(_RibbonItem.Tag, Olap.Data.PivotMeasure).UniqueName.ToUpper, SegmentationMeasure.UniqueName.ToUpper) Then
+                            If String.Equals(CType(_RibbonItem.Tag, Olap.Data.PivotMeasure).Name.ToUpper, SegmentationMeasure.Name.ToUpper) Then
                                 FoundSegmentationMeasure = True
                                 Exit For
                             End If

@@ -233,7 +233,7 @@ Partial Public Class SolutionSource
             MyWorksheet = New ReportSheetType("Sheet 1", MyDataSource.Conn)
 
             MyGroup = New ReportGroupType("Group 1")
-            MyReportPanel = New ReportPanelType(QueryTypeEnum.DAX, MyData, "PowerPanel 1", QueryUsageMode.Normal)
+            MyReportPanel = New ReportPanelType(QueryTypeEnum.DAXQuery, MyData, "PowerPanel 1", QueryUsageMode.Normal)
 
             MyGroup.ReportPanelTypes.Add(MyReportPanel)
             MyWorksheet.ReportGroupTypes.Add(MyGroup)

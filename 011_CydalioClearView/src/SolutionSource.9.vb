@@ -231,7 +231,7 @@ Partial Public Class SolutionSource
                             ' The node and the model entry are removed only after the disk
                             ' delete succeeded, so tree and model stay in step with the disk.
                             mvarSelectedNode.Remove()
-                            solutionFolder.Parent.Folders.Remove(solutionFolder)
+                            solutionFolder.Parent.SolutionFolders.Remove(solutionFolder)
 
                         End If
 

@@ -201,7 +201,7 @@ Public Class FormRepositoryUser
             End If
 
             If mvarUserGroup IsNot Nothing Then
-                Me.txtUserGroup.Text = mvarUserGroup.Name
+                Me.txtUserGroup.Text = mvarUserGroup.ObjectName
             End If
 
             ' Active Directory mode needs the display name, the group and all three system fields.
@@ -213,7 +213,7 @@ Public Class FormRepositoryUser
         Else
 
             If mvarUserGroup IsNot Nothing Then
-                Me.txtUserGroup.Text = mvarUserGroup.Name
+                Me.txtUserGroup.Text = mvarUserGroup.ObjectName
             End If
 
             ' Guest mode needs the guest name, the group and the password. The display name is not

@@ -305,7 +305,7 @@ Public Class FormSelectRepositoryUserOrUserGroup
 
             For Each myUserGroup In MyPowerPanelsRepository.UserGroups
 
-                mnodeUserGroup = New TreeNode(myUserGroup.Name)
+                mnodeUserGroup = New TreeNode(myUserGroup.ObjectName)
                 ' Groups use image 2 and users image 3 from the ImageList passed to the
                 ' constructor.
                 mnodeUserGroup.ImageIndex = 2

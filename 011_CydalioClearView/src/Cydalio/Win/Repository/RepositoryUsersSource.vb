@@ -141,7 +141,7 @@ Namespace Global.Cydalio.Win.Repository
                     End If
                 Next
                 If MyFoundFlag = False Then
-                    Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUserGroup.Name, 1, 1)
+                    Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUserGroup.ObjectName, 1, 1)
                     MyResultNode.Tag = MyUserGroup
                     ' The placeholder child gives the group an expand arrow before its users are
                     ' loaded. Its text must stay identical to the literal checked in IsDummyNode
@@ -150,7 +150,7 @@ Namespace Global.Cydalio.Win.Repository
                     Me.Nodes.Add(MyResultNode)
                 End If
             Else
-                Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUserGroup.Name, 1, 1)
+                Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUserGroup.ObjectName, 1, 1)
                 MyResultNode.Tag = MyUserGroup
                 MyResultNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                 Me.Nodes.Add(MyResultNode)
@@ -541,7 +541,7 @@ Namespace Global.Cydalio.Win.Repository
             Select Case True
                 Case Me.SelectedNode.Tag.GetType Is GetType(Repositories.UserGroup)
                     Dim MyUserGroup As Repositories.UserGroup = CType(Me.SelectedNode.Tag, Repositories.UserGroup)
-                    Dim MyName As String = "'" & MyUserGroup.Name & "'"
+                    Dim MyName As String = "'" & MyUserGroup.ObjectName & "'"
                     MyName &= " will be deleted permanently from the repository."
                     ' The second button (No) is the default, so pressing Enter does not delete.
                     MyFlag = MessageBox.Show(MyName, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No
