@@ -69,7 +69,7 @@ Partial Public Class DataOlapReport
             Return
         End If
 
-        If MyMember.MyDimension.IsTimeDimension Then
+        If MyMember.Dimension.IsTimeDimension Then
             LocMenu2 = New ToolStripMenuItem("Time Functions")
             LocMenu2.Tag = MyMember
             PrepareTimeFunctions(LocMenu2, MyMember)
@@ -121,7 +121,7 @@ Partial Public Class DataOlapReport
             End If
 
             ' The image index is taken from the level's dimension type.
-            LocMenu2 = New ToolStripMenuItem(LocLevel.ToString, Me.ImageList.Images(LocLevel.MyDimension.Type), AddressOf OnMenuReplaceMember)
+            LocMenu2 = New ToolStripMenuItem(LocLevel.ToString, Me.ImageList.Images(LocLevel.Dimension.Type), AddressOf OnMenuReplaceMember)
             LocCVMember = New CVMember(MyMember, MemberOption.Descendants)
             ' Records the target level so the handler knows how deep to expand the
             ' descendants.

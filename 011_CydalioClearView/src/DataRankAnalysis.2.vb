@@ -37,19 +37,19 @@ Partial Public Class DataRankAnalysis
             If item.Tag.GetType Is GetType(Member) Then
                 StringsToProcess.Add(CType(item.Tag, Member).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(Level) Then
-                StringsToProcess.Add(CType(item.Tag, Level).Dim_Hierarchy.UniqueName)
+                StringsToProcess.Add(CType(item.Tag, Level).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(CVMember) Then
                 StringsToProcess.Add(CType(item.Tag, CVMember).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(CVRangeMember) Then
                 StringsToProcess.Add(CType(item.Tag, CVRangeMember).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(CVTimeMember) Then
-                StringsToProcess.Add(CType(item.Tag, CVTimeMember).Dim_Hierarchy.UniqueName)
+                StringsToProcess.Add(CType(item.Tag, CVTimeMember).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(CalculatedMember) Then
-                StringsToProcess.Add(CType(item.Tag, CalculatedMember).Dim_Hierarchy.UniqueName)
+                StringsToProcess.Add(CType(item.Tag, CalculatedMember).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(CalculatedSet) Then
                 StringsToProcess.Add(CType(item.Tag, CalculatedSet).Dim_Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(Measure) Then
-                StringsToProcess.Add(CType(item.Tag, Measure).Dim_Hierarchy.UniqueName)
+                StringsToProcess.Add(CType(item.Tag, Measure).Hierarchy.UniqueName)
             ElseIf item.Tag.GetType Is GetType(NamedSet) Then
                 Dim ns As NamedSet = CType(item.Tag, NamedSet)
                 If ns.Hierarchies.Count > 0 Then

@@ -146,7 +146,7 @@ Partial Public Class DialogSelectSolutionObject
                         Case QueryTypeEnum.RankSector
                           Extension = " (Rank Trend Analysis)"
 
-                        Case QueryTypeEnum.SqlQuery
+                        Case QueryTypeEnum.MSSQLQuery
                           Extension = " (SQL Query)"
 
                       End Select

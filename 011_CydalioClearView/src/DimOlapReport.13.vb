@@ -169,7 +169,7 @@ Partial Public Class DimOlapReport
        MenuTemp = New ToolStripMenuItem("Expression", Nothing, AddressOf OnMenuAddToEditor)
        ' The Tag holds the expression rather than the member, so OnMenuAddToEditor can receive a
        ' different kind of object from the same menu.
-       MenuTemp.Tag = MyMember.CalculatedExpression
+       MenuTemp.Tag = MyMember.Expression
        MenuAddToEditor.DropDownItems.Add(MenuTemp)
    End Sub
 

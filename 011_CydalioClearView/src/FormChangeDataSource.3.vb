@@ -132,7 +132,7 @@ Partial Public Class FormChangeDataSource
     SolutionFiles = Nothing
 
     If MyParentNode.Tag.GetType Is GetType(SolutionFolder) Then
-      SolutionFiles = CType(CType(MyParentNode.Tag, SolutionFolder).Files, SolutionFiles)
+      SolutionFiles = CType(CType(MyParentNode.Tag, SolutionFolder).SolutionFiles, SolutionFiles)
     End If
 
     If SolutionFiles Is Nothing Then Exit Sub

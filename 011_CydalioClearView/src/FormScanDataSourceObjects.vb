@@ -406,7 +406,7 @@ Public Class FormScanDataSourceObjects
                                     If myReportPanel.DataSource Is Nothing = False Then
                                         ' Matching is by data source ID only; the server, database
                                         ' and cube text boxes play no part in it.
-                                        Found = CType(myReportPanel.DataSource, DataSource).ID.Equals(Me.mvarFindDataSource.ID)
+                                        Found = CType(myReportPanel.DataSource, DataSource).DataSourceID.Equals(Me.mvarFindDataSource.DataSourceID)
 
                                         If Found Then
                                             myPanelTreeNode.NodeFont = New Font(Me.tvLocation.Font, FontStyle.Bold)

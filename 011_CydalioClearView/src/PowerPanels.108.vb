@@ -302,10 +302,10 @@ Partial Public Class PowerPanels
                                 SelectedSparkline.LastColor = RCBSparklineColor.Color
                             Case SparklineColors.Axis
                                 SelectedSparkline.AxisColor = RCBSparklineColor.Color
-                            Case SparklineColors.Up
-                                SelectedSparkline.UpColor = RCBSparklineColor.Color
-                            Case SparklineColors.Down
-                                SelectedSparkline.DownColor = RCBSparklineColor.Color
+                            Case SparklineColors.TrendUp
+                                SelectedSparkline.TrendUpColor = RCBSparklineColor.Color
+                            Case SparklineColors.TrendDown
+                                SelectedSparkline.TrendDownColor = RCBSparklineColor.Color
                             Case SparklineColors.Unchanged
                                 SelectedSparkline.UnchangedColor = RCBSparklineColor.Color
                             Case SparklineColors.Trend
@@ -328,14 +328,14 @@ Partial Public Class PowerPanels
                                 RCBSparklineColor.Color = SelectedSparkline.TrendColor
                             Case SparklineColors.First
                                 RCBSparklineColor.Color = SelectedSparkline.FirstColor
-                            Case SparklineColors.Up
-                                RCBSparklineColor.Color = SelectedSparkline.UpColor
+                            Case SparklineColors.TrendUp
+                                RCBSparklineColor.Color = SelectedSparkline.TrendUpColor
                             Case SparklineColors.Axis
                                 RCBSparklineColor.Color = SelectedSparkline.AxisColor
                             Case SparklineColors.Low
                                 RCBSparklineColor.Color = SelectedSparkline.LowColor
-                            Case SparklineColors.Down
-                                RCBSparklineColor.Color = SelectedSparkline.DownColor
+                            Case SparklineColors.TrendDown
+                                RCBSparklineColor.Color = SelectedSparkline.TrendDownColor
                             Case SparklineColors.Unchanged
                                 RCBSparklineColor.Color = SelectedSparkline.UnchangedColor
                             Case SparklineColors.High

@@ -38,8 +38,8 @@ Partial Public Class PowerPanels
                     myClient = CType(myQuery.DataSource.DataSourceClient, DataSourceClient)
                     Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myDialog.ShowDialog(Me)
-                        If myDialog.DialogOk AndAlso myDialog.SelectedDataSource IsNot Nothing Then
-                            MyDataSource = CType(myDialog.SelectedDataSource, DataSource)
+                        If myDialog.DialogOk AndAlso myDialog.DataSource IsNot Nothing Then
+                            MyDataSource = CType(myDialog.DataSource, DataSource)
                         End If
                     End Using
                 End If
@@ -57,8 +57,8 @@ Partial Public Class PowerPanels
                     myClient = CType(mySourceQuery.DataSource.DataSourceClient, DataSourceClient)
                     Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
                         myConnection.ShowDialog(Me)
-                        If myConnection.DialogOk AndAlso myConnection.SelectedDataSource IsNot Nothing Then
-                            MyDataSource = CType(myConnection.SelectedDataSource, DataSource)
+                        If myConnection.DialogOk AndAlso myConnection.DataSource IsNot Nothing Then
+                            MyDataSource = CType(myConnection.DataSource, DataSource)
                         End If
                     End Using
                 End If

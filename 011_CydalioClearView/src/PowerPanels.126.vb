@@ -47,8 +47,8 @@ Partial Public Class PowerPanels
 
             ' A set value takes precedence over the default. An empty or null value falls back to
             ' DefaultValue.
-            If Not String.IsNullOrEmpty(MyParameter.Value) Then
-                RTB.Text = MyParameter.Value
+            If Not String.IsNullOrEmpty(MyParameter.CurrentValue) Then
+                RTB.Text = MyParameter.CurrentValue
             Else
                 RTB.Text = MyParameter.DefaultValue
             End If

@@ -232,7 +232,7 @@ Partial Public Class PowerPanels
                 oTarget.Maximum = CDec(oDistributionAnalysis.Segments(iSegment, oDistributionAnalysis.Segments.GetUpperBound(1)))
                 oTarget.Color = oDistributionAnalysis.ColorGradient(iColour)
                 oTarget.Visible = True
-                oTarget.Selected = False
+                oTarget.IsSelected = False
                 oTarget.Cells.Clear()
                 oDistributionAnalysis.Ranges.Add(oTarget)
                 iColour += 1

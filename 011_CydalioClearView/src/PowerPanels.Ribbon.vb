@@ -48,14 +48,14 @@ Partial Public Class PowerPanels
 			' Snapshot calculations label
 			lvarCalculationLabel = New RibbonLabel("Snapshot calculations")
 			lvarCalculationButton = New RibbonButton("Updated above Current")
-			lvarCalculationButton.Tag = SnapshotViews.UpdatedAboveCurrent
+			lvarCalculationButton.Tag = SnapshotViews.UpdatedOverCurrent
 			' The label goes in first so it heads the list. The first real option is selected
 			' just below so that the label never becomes the selection.
 			RCBSimpleCalculations.Items.Add(lvarCalculationLabel)
 			RCBSimpleCalculations.Items.Add(lvarCalculationButton)
 			RCBSimpleCalculations.SelectedItem = lvarCalculationButton
 			lvarCalculationButton = New RibbonButton("Current above Updated")
-			lvarCalculationButton.Tag = SnapshotViews.CurrentAboveUpdated
+			lvarCalculationButton.Tag = SnapshotViews.CurrentOverUpdated
 			RCBSimpleCalculations.Items.Add(lvarCalculationButton)
 			lvarCalculationButton = New RibbonButton("Difference (Current - Updated)")
 			lvarCalculationButton.Tag = SnapshotViews.Difference
@@ -131,10 +131,10 @@ Partial Public Class PowerPanels
 			lvarIconButton.Tag = SnapshotSimpleIcons.Face
 			RCBSimpleIcons.Items.Add(lvarIconButton)
 			lvarIconButton = New RibbonButton("Guage")
-			lvarIconButton.Tag = SnapshotSimpleIcons.Guage
+			lvarIconButton.Tag = SnapshotSimpleIcons.Gauge
 			RCBSimpleIcons.Items.Add(lvarIconButton)
 			lvarIconButton = New RibbonButton("Reverse Guage")
-			lvarIconButton.Tag = SnapshotSimpleIcons.ReverseGuage
+			lvarIconButton.Tag = SnapshotSimpleIcons.ReverseGauge
 			RCBSimpleIcons.Items.Add(lvarIconButton)
 			lvarIconButton = New RibbonButton("Road Sign")
 			lvarIconButton.Tag = SnapshotSimpleIcons.RoadSign
@@ -441,11 +441,11 @@ Partial Public Class PowerPanels
 					RTBIconDown.SmallImage = ImageList16.Images(144)
 					RTBIconFlat.SmallImage = ImageList16.Images(145)
 					RTBIconUp.SmallImage = ImageList16.Images(143)
-				Case SnapshotSimpleIcons.Guage
+				Case SnapshotSimpleIcons.Gauge
 					RTBIconDown.SmallImage = ImageList16.Images(132)
 					RTBIconFlat.SmallImage = ImageList16.Images(133)
 					RTBIconUp.SmallImage = ImageList16.Images(131)
-				Case SnapshotSimpleIcons.ReverseGuage
+				Case SnapshotSimpleIcons.ReverseGauge
 					RTBIconDown.SmallImage = ImageList16.Images(135)
 					RTBIconFlat.SmallImage = ImageList16.Images(136)
 					RTBIconUp.SmallImage = ImageList16.Images(134)

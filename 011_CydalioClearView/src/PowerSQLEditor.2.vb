@@ -576,7 +576,7 @@ Partial Public Class PowerSQLEditor
         Me.SPResults.Indent = 0
         Me.SPResults.Location = New System.Drawing.Point(0, 0)
         Me.SPResults.Name = "SPResults"
-        Me.SPResults.PanelDescription = ""
+        Me.SPResults.Description = ""
         Me.SPResults.PanelGuid = "_2BF02FA-AAA1-4469-AA63-CB8057AE6B3"
         Me.SPResults.PanelValue = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPResults.ShowBorder = True
@@ -622,7 +622,7 @@ Partial Public Class PowerSQLEditor
         Me.SPEditor.Indent = 0
         Me.SPEditor.Location = New System.Drawing.Point(200, 152)
         Me.SPEditor.Name = "SPEditor"
-        Me.SPEditor.PanelDescription = ""
+        Me.SPEditor.Description = ""
         Me.SPEditor.PanelGuid = "_B3E7DA9-CF68-4BBF-9137-F41DF43A23F"
         Me.SPEditor.PanelValue = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPEditor.ShowBorder = True

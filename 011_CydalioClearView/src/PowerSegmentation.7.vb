@@ -183,7 +183,7 @@ Partial Public Class PowerSegmentation
                     End If
                 End If
 
-            Case SegmentationEvents.SAExecuteCompleted, SegmentationEvents.SACancel,
+            Case SegmentationEvents.ExecutionCompleted, SegmentationEvents.SACancel,
                  SegmentationEvents.SAUpdateDataCompleted, SegmentationEvents.SAClear
 
                 DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
@@ -229,7 +229,7 @@ Partial Public Class PowerSegmentation
             Case SegmentationEvents.SARemove
                 Me.SetPanelProgress("Removing Segmentation Analysis...")
 
-            Case SegmentationEvents.SAExecuteCompleted
+            Case SegmentationEvents.ExecutionCompleted
                 Me.SetPanelProgress(String.Empty, False)
 
             Case SegmentationEvents.SAUpdateDataCompleted

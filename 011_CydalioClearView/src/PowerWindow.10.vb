@@ -210,7 +210,7 @@ Partial Public Class PowerWindow
                 ' + highSegments, or this index throws IndexOutOfRangeException.
                 range.Color = distribution.GradientColors(rangeIndex)
                 range.Visible = True
-                range.Selected = False
+                range.IsSelected = False
                 range.Cells.Clear()
                 distribution.Ranges.Add(range)
                 rangeIndex += 1

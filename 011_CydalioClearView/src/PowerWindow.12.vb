@@ -141,9 +141,9 @@ Partial Public Class PowerWindow
             ' When there is a measure, this value is overwritten by the item-count check below.
             ' When Measure is Nothing, only this button changes; the group visibility and the
             ' other buttons keep their previous state.
-            RBDistributionCheckAll.Enabled = (MyDistributionAnalysis.Measure IsNot Nothing)
+            RBDistributionCheckAll.Enabled = (MyDistributionAnalysis.PivotMeasure IsNot Nothing)
 
-            If MyDistributionAnalysis IsNot Nothing AndAlso MyDistributionAnalysis.Measure IsNot Nothing Then
+            If MyDistributionAnalysis IsNot Nothing AndAlso MyDistributionAnalysis.PivotMeasure IsNot Nothing Then
                 Me.RGDistribution.Visible = True
                 ' An empty item list disables all four buttons but still shows the group.
                 RBDistributionCheckAll.Enabled = (MyDistributionAnalysis.Items.Count > 0)

@@ -88,13 +88,13 @@ Partial Public Class PowerWindow
 
             If MyMeasure.HasConditionalFormat = True Then
 
-                MyTitle = CStr(MyMeasure.MeasureName)
+                MyTitle = CStr(MyMeasure.Name)
 
                 ' shorten title if necessary for display purposes
                 If MyTitle.Length > 20 Then
                     RBConditional.Text = MyTitle.Substring(0, Math.Min(20, MyTitle.Length)) & "..."
                 Else
-                    RBConditional.Text = MyMeasure.MeasureName
+                    RBConditional.Text = MyMeasure.Name
                 End If
 
                 ' The header label is added only once the first formatted measure is found. With

@@ -232,7 +232,7 @@ Partial Public Class PowerWindow
                 MyPivot.ResizeRowsAuto = Not MyPivot.ResizeRowsAuto
                 UpdateRegisteredPivotUserInterfaces(MyPivot)
             Case MySender Is Me.MenuAutoResizeColumns
-                MyPivot.ResizeColumnsAuto = Not MyPivot.ResizeColumnsAuto
+                MyPivot.AutoResizeColumns = Not MyPivot.AutoResizeColumns
                 UpdateRegisteredPivotUserInterfaces(MyPivot)
         End Select
 

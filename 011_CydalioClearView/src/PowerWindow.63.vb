@@ -70,10 +70,10 @@ Partial Public Class PowerWindow
         Next
 
         ' Calcs
-        If MyPivotTable.CalcRowCols.Count > 0 Then
+        If MyPivotTable.CalculatedRowCols.Count > 0 Then
             ' Each calculated row or column may tick its own button, so several buttons can end up
             ' checked.
-            For Each MyCalc As CalculatedRowCol In MyPivotTable.CalcRowCols
+            For Each MyCalc As CalculatedRowCol In MyPivotTable.CalculatedRowCols
                 Dim IsChecked As Boolean = False
 
                 ' Columns

@@ -71,7 +71,7 @@ Partial Public Class PowerWindow
             ' All four ways a run can end share this branch, so the indicator is hidden and the
             ' status goes back to Ready whether the run finished, was cancelled, failed or timed
             ' out.
-            Case RankTrendTableEvents.ExecuteFinish, RankTrendTableEvents.ExecuteCancel, RankTrendTableEvents.ExecuteError, RankTrendTableEvents.ExecuteTimeout
+            Case RankTrendTableEvents.ExecuteFinish, RankTrendTableEvents.ExecuteCancel, RankTrendTableEvents.ExecutionError, RankTrendTableEvents.ExecuteTimeout
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
                     If MyPanel.Indicators.Count > 0 And MyPanel.Indicators(0).Visible Then
@@ -80,7 +80,7 @@ Partial Public Class PowerWindow
                 End If
                 ' Only an error whose data is exactly an ApplicationError marks the indicator as
                 ' failed and flags the document. Other error data just hides the indicator.
-                If MyProperty = RankTrendTableEvents.ExecuteError Then
+                If MyProperty = RankTrendTableEvents.ExecutionError Then
                     If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             Dim MyErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)

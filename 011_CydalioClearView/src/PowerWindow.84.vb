@@ -162,7 +162,7 @@ Partial Public Class PowerWindow
                 ' segmentation control.
                 Select Case True
                     Case Not IsNothing(Me.PivotTable)
-                        Me.PivotTable.ExecuteOperation(PivotTableOperations.RunSegmentation, MySegmentation)
+                        Me.PivotTable.ExecuteOperation(PivotTableOperations.Segmentation_Run, MySegmentation)
                     Case Not IsNothing(Me.Segmentation)
                 End Select
 

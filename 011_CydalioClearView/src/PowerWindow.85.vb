@@ -157,7 +157,7 @@ Partial Public Class PowerWindow
         ' and the panels are not reloaded.
         Select Case True
             Case Not Me.PivotTable Is Nothing
-                Me.PivotTable.PerformOperation(PivotTableOperations.RunSegmentation, MySegmentation)
+                Me.PivotTable.PerformOperation(PivotTableOperations.Segmentation_Run, MySegmentation)
                 Me.SegmentationExplorer.SummaryPanel.LoadSegmentation(MySegmentation)
                 Me.SegmentationExplorer.ChartPanel.LoadSegmentation(MySegmentation)
                 Me.SegmentationExplorer.PivotPanel.LoadSegmentation(MySegmentation)

@@ -97,7 +97,7 @@ Partial Public Class PowerWindow
 
         Select Case MyProperty
             'Execute Query
-            Case SegmentationEvents.ExecuteQuery
+            Case SegmentationEvents.ExecutingQuery
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     SegmentationPanel = CType(MySender.Parent, SmartPanel)
 
@@ -168,7 +168,7 @@ Partial Public Class PowerWindow
                     End If
                 End If
 
-            Case SegmentationEvents.ExecuteQuery
+            Case SegmentationEvents.ExecutingQuery
                 SetPanelProgress("Executing query...")
 
             Case SegmentationEvents.QueryExecuted

@@ -55,7 +55,7 @@ Partial Public Class PowerWindow
             oLabel = New C1.Win.C1Ribbon.RibbonLabel("Snapshot calculations")
 
             oItem = New C1.Win.C1Ribbon.RibbonButton("Updated above Current")
-            oItem.Tag = Win.OLAP.SnapshotViews.UpdatedAboveCurrent
+            oItem.Tag = Win.OLAP.SnapshotViews.UpdatedOverCurrent
             ' The label is added first, so index 0 is never a selectable option. The first
             ' button after it becomes the default selection.
             Me.RCBSimpleCalculations.Items.Add(oLabel)
@@ -63,7 +63,7 @@ Partial Public Class PowerWindow
             Me.RCBSimpleCalculations.SelectedItem = oItem
 
             oItem = New C1.Win.C1Ribbon.RibbonButton("Current above Updated")
-            oItem.Tag = Win.OLAP.SnapshotViews.CurrentAboveUpdated
+            oItem.Tag = Win.OLAP.SnapshotViews.CurrentOverUpdated
             Me.RCBSimpleCalculations.Items.Add(oItem)
 
             oItem = New C1.Win.C1Ribbon.RibbonButton("Difference (Current - Updated)")

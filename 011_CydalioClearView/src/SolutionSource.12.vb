@@ -162,7 +162,7 @@ Partial Public Class SolutionSource
                     oCopyDS = CType(mvarPPCopyObject.Tag, DataSource)
                     ' The copied data source's client supplies the connection string compared
                     ' below, so without a client nothing is pasted.
-                    If oCopyDS.Client Is Nothing Then Return
+                    If oCopyDS.DataSourceClient Is Nothing Then Return
 
                     vNewName = oDSC.GetNewName(oCopyDS)
 
@@ -175,7 +175,7 @@ Partial Public Class SolutionSource
 
                     ' Same connection string, or the ID already exists on the target, uses the
                     ' two-argument Copy. Any other case also passes DeepLook.
-                    If String.Equals(oDSC.Connection.ConnectionString, oCopyDS.Client.Connection.ConnectionString) Then
+                    If String.Equals(oDSC.Connection.ConnectionString, oCopyDS.DataSourceClient.Connection.ConnectionString) Then
                         oDS = CType(oCopyDS.Copy(oDSC, vNewName), DataSource)
                     ElseIf oDSC.IsDataSourceIDExists(oCopyDS) Then
                         oDS = CType(oCopyDS.Copy(oDSC, vNewName), DataSource)

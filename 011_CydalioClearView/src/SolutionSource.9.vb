@@ -290,7 +290,7 @@ Partial Public Class SolutionSource
                        mvarSelectedNode.Tag.GetType() Is GetType(SolutionFile) Then
 
                         mvarSelectedNode.Remove()
-                        solutionFolder2.Files.Remove(reportFile)
+                        solutionFolder2.SolutionFiles.Remove(reportFile)
 
                     End If
 
