@@ -68,7 +68,7 @@ Partial Public Class DimOlapReport
         End If
 
         ' Only custom groups can be created, configured, deleted or refreshed from here.
-        If MyMember.GroupType = MeasureGroupEnum.Custom Then
+        If MyMember.MeasureGroupType = MeasureGroupEnum.Custom Then
             PopupMenu.Items.Add(New ToolStripSeparator)
 
             MyMenu = New ToolStripMenuItem(Resources_ClearView.CreateGroup, Nothing, AddressOf OnMenuCreate)

@@ -15,7 +15,7 @@ Partial Public Class DimOlapReport
     Private Overloads Sub PreparePopupMenuForOlapReport(ByVal MyParserBuilder As ParserBuilder, ByVal MyMember As NamedSetGroup)
 
         ' Only groups of type Sets get a menu. Other groups add nothing.
-        If MyMember Is Nothing OrElse MyParserBuilder Is Nothing OrElse MyMember.GroupType <> NamedSetGroupEnum.Sets Then Exit Sub
+        If MyMember Is Nothing OrElse MyParserBuilder Is Nothing OrElse MyMember.GroupType <> NamedSetGroupEnum.NamedSets Then Exit Sub
 
         Dim m As ToolStripMenuItem
 

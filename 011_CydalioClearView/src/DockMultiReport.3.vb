@@ -80,7 +80,7 @@ Partial Public Class DockMultiReport
 
                 ' Segmentation is the only branch built with the Segmentation mode, and its
                 ' Execute below is gated on that mode.
-                Dim MyPanelType As ReportPanelType = New ReportPanelType(seg.Caption, seg, "PowerPanel 1", QueryUsageMode.Segmentation)
+                Dim MyPanelType As ReportPanelType = New ReportPanelType(seg.PanelCaption, seg, "PowerPanel 1", QueryUsageMode.Segmentation)
 
                 MyReportGroup.ReportPanelTypes.Add(MyPanelType)
                 MySheet.ReportGroupTypes.Add(MyReportGroup)
@@ -112,7 +112,7 @@ Partial Public Class DockMultiReport
 
                 ' The rank-trend panel is built with the RankTrend mode, and its Execute below is
                 ' gated on that mode.
-                MyPanelType = New ReportPanelType(MyTable.Caption, MyTable, "PowerPanel 1", QueryUsageMode.RankTrend)
+                MyPanelType = New ReportPanelType(MyTable.PanelCaption, MyTable, "PowerPanel 1", QueryUsageMode.RankTrend)
 
                 MyReportGroup.ReportPanelTypes.Add(MyPanelType)
                 MySheet.ReportGroupTypes.Add(MyReportGroup)
@@ -168,7 +168,7 @@ Partial Public Class DockMultiReport
                 Dim MyReportGroup As Cydalio.Solutions.ReportGroupType = _
                     New Cydalio.Solutions.ReportGroupType("Group 1")
 
-                Dim MyPanelType As ReportPanelType = New ReportPanelType(MySQL.Caption, MySQL, "PowerPanel 1", QueryUsageMode.VisualControls)
+                Dim MyPanelType As ReportPanelType = New ReportPanelType(MySQL.PanelCaption, MySQL, "PowerPanel 1", QueryUsageMode.VisualControls)
 
                 MyReportGroup.ReportPanelTypes.Add(MyPanelType)
                 MySheet.ReportGroupTypes.Add(MyReportGroup)

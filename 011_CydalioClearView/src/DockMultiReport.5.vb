@@ -183,7 +183,7 @@ Partial Public Class DockMultiReport
 
                                             If Not String.IsNullOrEmpty(myViewer.Text) AndAlso String.Equals(myReportGroup.GroupName, myViewer.Text) Then
 
-                                                For Each myReportPanel As Solutions.ReportPanel In myReportGroup.Panels
+                                                For Each myReportPanel As Solutions.ReportPanel In myReportGroup.ReportPanels
 
                                                     For Each mySmartPanel In myViewer.TabPagesPanels
 

@@ -67,7 +67,7 @@ Partial Public Class DockMultiReport
                                     newGroup.SortOrder = CInt(smartPanelGrouping.ColumnOrder)
 
                                     For Each panel As Cydalio.Win.Controls.SmartPanel In smartPanelGrouping.Panels
-                                        Dim panelType As Cydalio.Solutions.ReportPanelType = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.Web, Nothing, panel.Name, Cydalio.Solutions.QueryUsageMode.ReportGroup)
+                                        Dim panelType As Cydalio.Solutions.ReportPanelType = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.WebBrowser, Nothing, panel.Name, Cydalio.Solutions.QueryUsageMode.ReportGroup)
                                         'Set the properties of panel and assign the query of grid to panel
                                         panelType.ValueChoice = panel.Layouts(0).ValueChoice
                                         panelType.PanelName = panel.PanelName
@@ -82,7 +82,7 @@ Partial Public Class DockMultiReport
                                                 panelType.Query = CType(panel.Grids(0), Cydalio.Solutions.IQuery).CopyQuery()
                                                 'Save Panel Groupings
                                                 panelType.PanelGrouping = CType(panel.Grids(0), Cydalio.Solutions.IQuery).CopyGrouping()
-                                                panelType.QueryType = CType(panel.Grids(0), Cydalio.Solutions.IQuery).QueryType
+                                                panelType.Type = CType(panel.Grids(0), Cydalio.Solutions.IQuery).QueryType
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(panel.Name) Then

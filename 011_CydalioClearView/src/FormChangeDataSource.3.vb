@@ -159,7 +159,7 @@ Partial Public Class FormChangeDataSource
     ' other files still load.
     Try
 
-      Dim MySheetTypes As ReportSheetTypes = MySolutionFile.SheetTypes
+      Dim MySheetTypes As ReportSheetTypes = MySolutionFile.ReportSheetTypes
       Dim MySheetType As ReportSheetType
       Dim MyGroupType As ReportGroupType
       Dim MyPanelType As ReportPanelType

@@ -79,7 +79,7 @@ Partial Public Class IconSetRuleSource
                 .Type = IconSetsRuleTypeEnum.Number
             End If
             If RuleType.Text = btnPercent.Text Then
-                .Type = IconSetsRuleTypeEnum.Percent
+                .Type = IconSetsRuleTypeEnum.Percentage
             End If
         End With
     End Sub

@@ -29,7 +29,7 @@ Partial Public Class PowerDAXEditor
 		' The form receives key events before the focused control does.
 		Me.KeyPreview = True
 		Me.Caption = Me.mvarCaller.Panel.AlternateText
-		Me.mvarDataSource = MySource.DataSource
+		Me.mvarDataSource = MySource.QueryDataSource
 
 		' Only this constructor sets the styles; the other two leave them Nothing.
 		Me.mvarPivotStyles = MySource.Table.Styles

@@ -33,7 +33,7 @@ Partial Public Class PowerDAXEditor
 
             ' Completion leaves the status bar as it is. Later onDisplaying, onDisplayed or
             ' onFinished events change it.
-            Case DAXTableEvents.onCompleted
+            Case DAXTableEvents.ExecutionCompleted
 
             Case DAXTableEvents.onExecuting
                 Me.SetPanelProgress("Executing query...", True)
@@ -47,7 +47,7 @@ Partial Public Class PowerDAXEditor
             Case DAXTableEvents.onFinished
                 Me.SetPanelProgress(String.Empty, False)
 
-            Case DAXTableEvents.onError
+            Case DAXTableEvents.ExecutionError
                 If MyData IsNot Nothing Then
                     MyError = TryCast(MyData, ErrorInfo.ApplicationError)
                     If Not String.IsNullOrEmpty(MyError.Message) Then

@@ -36,7 +36,7 @@ Partial Public Class PowerMDXEditor
         mvarResult = False
         ' All three parts are required; a query with measures but no row or column axis is
         ' rejected.
-        mvarResult = mvarPivotData.Measures.Count > 0 AndAlso
+        mvarResult = mvarPivotData.PivotMeasures.Count > 0 AndAlso
                      Not String.IsNullOrEmpty(mvarPivotData.ColumnsExpression)
         mvarResult = mvarResult AndAlso
                      Not String.IsNullOrEmpty(mvarPivotData.RowsExpression)

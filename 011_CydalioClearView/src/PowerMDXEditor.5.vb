@@ -103,7 +103,7 @@ Partial Public Class PowerMDXEditor
                                     Query.Layout = MDXData.Layout
                                     Query.Formatting = MDXData.Formatting
                                     Query.CubeName = MDXData.CubeName
-                                    Query.Filters = MDXData.Filters
+                                    Query.Filters = MDXData.PivotFilters
                                 End If 'If MDXData IsNot Nothing
 
                                 ' The save goes through the query's own SolutionFile, not through

@@ -53,7 +53,7 @@ Partial Public Class PowerPanels
                 RTB.Text = MyParameter.DefaultValue
             End If
 
-            Select Case CType(MyParameter.ParameterType, PivotParameterTypeEnum)
+            Select Case CType(MyParameter.Type, PivotParameterTypeEnum)
                 Case PivotParameterTypeEnum.stringType
                     Dim RB As CVRibbonButton
                     RB = New CVRibbonButton("...")

@@ -129,7 +129,7 @@ Partial Public Class PowerPanels
 
                 ' Measure groups, the filter limit and the four measure and filter groups are
                 ' all shown only when the table has a data source.
-                Me.btnMeasureGroups.Visible = (Not MyPivotTable.DataSource Is Nothing)
+                Me.btnMeasureGroups.Visible = (Not MyPivotTable.QueryDataSource Is Nothing)
                 Me.btnFiltersLimit.Visible = Me.btnMeasureGroups.Visible
 
                 Me.grpFilters.Visible = Me.btnFiltersLimit.Visible

@@ -214,7 +214,7 @@ Partial Public Class PowerPanels
 
         If MyTag.GetType IsNot GetType(Cydalio.Connectors.Olap.Hierarchy) Then Exit Sub
 
-        Me.ActiveTable.ManageOperation(PivotTableOperations.RepaceSubcube, MyTag)
+        Me.ActiveTable.ManageOperation(PivotTableOperations.ReplaceSubcube, MyTag)
 
     End Sub
 
