@@ -26,7 +26,7 @@ Partial Public Class CubeObjectsSource
             If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
                 MyMembers = SelectLevelMembers(MyLevel)
             Else
-                MyMembers = Provider.GetLevelMembers(MyLevel)
+                MyMembers = MyLevel.Cube.Members(MyLevel)
             End If
 
             If Not MyMembers Is Nothing AndAlso MyMembers.Count > 0 Then
@@ -39,7 +39,7 @@ Partial Public Class CubeObjectsSource
                     ' Members with a formula are calculated members and get their own icon. The
                     ' same index is passed for the selected image, so the icon does not change on
                     ' selection.
-                    If String.IsNullOrEmpty(myMember.Formula) Then
+                    If String.IsNullOrEmpty(myMember.Expression) Then
                         myTreeNode = New TreeNode(myMember.Caption, 82, 82)
                     Else
                         myTreeNode = New TreeNode(myMember.Caption, 84, 84)
@@ -47,7 +47,7 @@ Partial Public Class CubeObjectsSource
                     myTreeNode.Tag = myMember
                     Me.Nodes.Add(myTreeNode)
 
-                    HasChildren = (myMember.Children > 0)
+                    HasChildren = (myMember.ChildCount > 0)
                     ' The placeholder child gives the node an expand button. Its real children are
                     ' loaded later.
                     If HasChildren Then myTreeNode.Nodes.Add(New TreeNode("_node_Dummy_"))
@@ -76,7 +76,7 @@ Partial Public Class CubeObjectsSource
             If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
                 MyMembers = SelectLevelMembers(MyLevel)
             Else
-                MyMembers = MyLevel.Cube.GetLevelMembers(MyLevel)
+                MyMembers = MyLevel.Cube.Members(MyLevel)
             End If
 
             If Not MyMembers Is Nothing AndAlso MyMembers.Count > 0 Then
@@ -85,7 +85,7 @@ Partial Public Class CubeObjectsSource
                 Dim myMember As Member
                 Dim mySubChildrenCount As Integer
                 For Each myMember In MyMembers
-                    If myMember.Formula = "" Then
+                    If myMember.Expression = "" Then
                         myTreechNode = New TreeNode(myMember.Caption, 82, 82)
                     Else
                         myTreechNode = New TreeNode(myMember.Caption, 84, 84)
@@ -96,15 +96,15 @@ Partial Public Class CubeObjectsSource
 
                     ' When the level has a single member, its children are loaded now and the node
                     ' is expanded. This saves the user one click on a lone root.
-                    If MyMembers.Count = 1 AndAlso MyMembers(0).Children > 0 Then
+                    If MyMembers.Count = 1 AndAlso MyMembers(0).ChildCount > 0 Then
                         Dim myMemberMember As Member
                         Dim myTreeNode As TreeNode
 
-                        ' Only a Children value of exactly 1000 triggers an exact count. Any other
+                        ' Only a ChildCount of exactly 1000 triggers an exact count. Any other
                         ' positive value is compared against MaxMembers as 1000.
                         mySubChildrenCount = 1000
-                        If MyMembers(0).Children = 1000 Then
-                            mySubChildrenCount = MyMembers(0).Cube.GetMemberChildrenCount(MyMembers(0).UniqueName)
+                        If MyMembers(0).ChildCount = 1000 Then
+                            mySubChildrenCount = MyMembers(0).TrueChildCount
                             ' Comparing an Integer to Nothing compares it to 0, so an empty count
                             ' is treated as 1000.
                             If mySubChildrenCount = Nothing Then mySubChildrenCount = 1000
@@ -112,24 +112,24 @@ Partial Public Class CubeObjectsSource
 
                         If mySubChildrenCount <= MyMembers(0).Hierarchy.MaxMembers Then
                             Dim mySubMembers As Members = Nothing
-                            mySubMembers = MyMembers(0).Cube.GetMemberMembers(MyMembers(0))
+                            mySubMembers = MyMembers(0).Cube.Members(MyMembers(0))
                             If Not mySubMembers Is Nothing AndAlso mySubMembers.Count > 0 Then
                                 For Each myMemberMember In mySubMembers
-                                    If myMemberMember.Formula = "" Then
+                                    If myMemberMember.Expression = "" Then
                                         myTreeNode = New TreeNode(myMemberMember.Caption, 82, 82)
                                     Else
                                         myTreeNode = New TreeNode(myMemberMember.Caption, 84, 84)
                                     End If
                                     myTreeNode.Tag = myMemberMember
                                     myTreechNode.Nodes.Add(myTreeNode)
-                                    If myMemberMember.Children > 0 Then
+                                    If myMemberMember.ChildCount > 0 Then
                                         myTreeNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                                     End If
                                 Next
                             End If
                         End If
                         If myTreechNode.Nodes.Count > 0 Then myTreechNode.Expand()
-                    ElseIf myMember.Children > 0 Then
+                    ElseIf myMember.ChildCount > 0 Then
                         myTreechNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                     End If
                 Next
@@ -140,112 +140,6 @@ Partial Public Class CubeObjectsSource
         If Me.Nodes.Count > 0 Then Me.Nodes(0).Expand()
     End Sub
 
-    ''' <summary>
-    ''' Adds the members of the level tagged on the node as its children.
-    ''' </summary>
-    Protected Overridable Sub AddLevelMembers(ByVal ParentNode As TreeNode)
-        If ParentNode Is Nothing Then Exit Sub
-        If ParentNode.Tag Is Nothing Then Exit Sub
-        ' The exact type is compared, so nodes tagged with a subclass of Level are ignored.
-        If Not ParentNode.Tag.GetType Is GetType(Level) Then Exit Sub
-
-        Dim MyLevel As Level
-
-        Me.Cursor = Cursors.WaitCursor
-
-        MyLevel = CType(ParentNode.Tag, Level)
-        Dim MyMembers As Members = Nothing
-        If MyLevel.MemberCount >= MyLevel.Hierarchy.MaxMembers Then
-            MyMembers = SelectLevelMembers(MyLevel)
-        Else
-            MyMembers = Provider.GetLevelMembers(MyLevel)
-        End If
-
-        Me.BeginUpdate()
-        If Not MyMembers Is Nothing AndAlso MyMembers.Count > 0 Then
-            Dim myParentNode As TreeNode
-            For Each mvarMember As Member In MyMembers
-                If mvarMember.Formula = "" Then
-                    myParentNode = New TreeNode(mvarMember.Caption, 82, 82)
-                Else
-                    myParentNode = New TreeNode(mvarMember.Caption, 84, 84)
-                End If
-                myParentNode.Tag = mvarMember
-                ParentNode.Nodes.Add(myParentNode)
-                If mvarMember.Children > 0 Then
-                    myParentNode.Nodes.Add(New TreeNode("_node_Dummy_"))
-                End If
-            Next
-        End If
-        ' A node that got no children keeps a placeholder, so it can still be expanded again.
-        If ParentNode.GetNodeCount(False) = 0 Then
-            ParentNode.Nodes.Add(New TreeNode("_node_Dummy_"))
-        End If
-        Me.EndUpdate()
-        Me.Cursor = Cursors.Default
-    End Sub
-    ''' <summary>
-    ''' Adds the children of the member tagged on the node. The user is asked to pick a subset when
-    ''' there are too many.
-    ''' </summary>
-    Protected Overridable Sub AddMemberMembers(ByVal ParentNode As TreeNode)
-        If ParentNode Is Nothing Then Exit Sub
-        If ParentNode.Tag Is Nothing Then Exit Sub
-        ' The exact type is compared, so nodes tagged with a subclass of Member are ignored.
-        If Not ParentNode.Tag.GetType Is GetType(Member) Then Exit Sub
-
-        Dim MyMembers As Members
-        Dim mvrMember As Member
-
-        Me.Cursor = Cursors.WaitCursor
-
-        Dim mySubChidrenCount As Integer
-        mvrMember = CType(ParentNode.Tag, Member)
-        MyMembers = Nothing
-        If mvrMember.Children >= mvrMember.Hierarchy.MaxMembers Then
-            mySubChidrenCount = 1000
-            ' A value of exactly 1000 is taken as a capped count, so the real count is asked from
-            ' the control's cube. A result of 0 falls back to 1000. For example, with MaxMembers
-            ' 500 and a reported 1000 children, a real count of 300 loads all 300 without asking
-            ' the user.
-            If mvrMember.Children = 1000 Then
-                mySubChidrenCount = mvarCube.GetMemberChildrenCount(mvrMember.UniqueName)
-                If mySubChidrenCount = Nothing Then mySubChidrenCount = 1000
-            End If
-
-            If mySubChidrenCount >= mvrMember.Hierarchy.MaxMembers Then
-                MyMembers = SelectMemberMembers(mvrMember)
-            Else
-                MyMembers = Provider.GetMemberMembers(mvrMember)
-            End If
-        Else
-            MyMembers = Provider.GetMemberMembers(mvrMember)
-        End If
-
-        Me.BeginUpdate()
-        If Not MyMembers Is Nothing AndAlso MyMembers.Count > 0 Then
-            Dim myParentNode As TreeNode
-
-            For Each mvarMember As Member In MyMembers
-                If mvarMember.Formula = "" Then
-                    myParentNode = New TreeNode(mvarMember.Caption, 82, 82)
-                Else
-                    myParentNode = New TreeNode(mvarMember.Caption, 84, 84)
-                End If
-                myParentNode.Tag = mvarMember
-                ParentNode.Nodes.Add(myParentNode)
-
-                If mvarMember.Children > 0 Then
-                    myParentNode.Nodes.Add(New TreeNode("_node_Dummy_"))
-                End If
-            Next
-        End If
-        If ParentNode.GetNodeCount(False) = 0 Then
-            ParentNode.Nodes.Add(New TreeNode("_node_Dummy_"))
-        End If
-        Me.EndUpdate()
-        Me.Cursor = Cursors.Default
-    End Sub
 #End Region
 
 End Class

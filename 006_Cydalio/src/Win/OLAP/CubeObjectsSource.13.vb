@@ -92,46 +92,6 @@ Partial Public Class CubeObjectsSource
         Return MyMembers
 
     End Function
-    ''' <summary>
-    ''' Same flow as SelectLevelMembers, but starting from a member and with no status-bar notices.
-    ''' </summary>
-    Protected Overridable Function SelectMemberMembers(ByRef MyStartMember As Cydalio.Connectors.Olap.Member) As Cydalio.Connectors.Olap.Members
-        Dim MyMembers As Cydalio.Connectors.Olap.Members = Nothing
-        Dim SearchType As FilterOptionEnum = FilterOptionEnum.None
-        Dim EditVar As Cydalio.Win.OLAP.Source.DialogSearchMembersComplex
-        Dim IncludeMode As Integer
-        Dim MyConditions As SearchConditions
-        Dim MyComplexConditions As SearchConditions
-
-        EditVar = New Cydalio.Win.OLAP.Source.DialogSearchMembersComplex(MyStartMember, ConnectorName, False)
-        Try
-            EditVar.Designer = Me
-            If EditVar.Execute() Then
-                SearchType = CType(EditVar.SearchOption, FilterOptionEnum)
-            End If
-            IncludeMode = EditVar.IncludeMode
-
-            Select Case SearchType
-                Case FilterOptionEnum.None
-                Case FilterOptionEnum.All
-                    MyMembers = db.GetMembers(MyStartMember)
-                Case FilterOptionEnum.Simple, FilterOptionEnum.Advanced
-                    MyConditions = EditVar.SearchConditions
-                    If Not (MyConditions Is Nothing) AndAlso MyConditions.Count > 0 Then
-                        MyMembers = db.GetMembers(MyConditions)
-                    End If
-                Case FilterOptionEnum.Complex
-                    MyComplexConditions = EditVar.SearchConditions
-                    If Not (MyComplexConditions Is Nothing) AndAlso MyComplexConditions.Count > 0 Then
-                        MyMembers = db.GetMembers(MyComplexConditions)
-                    End If
-            End Select
-
-        Finally
-            If Not (EditVar Is Nothing) Then EditVar.Dispose()
-        End Try
-        Return MyMembers
-    End Function
     Protected Overridable Function NodeHitTest(ByVal x As Integer, ByVal y As Integer) As TreeNode
         ' x and y are client coordinates of the tree. The result is Nothing when no node lies at
         ' that point.
@@ -139,56 +99,5 @@ Partial Public Class CubeObjectsSource
     End Function
 
 
-    Protected Overridable Sub AddKPIs(ByVal MyNode As TreeNode)
-        Dim MyKPI As KPI
-
-        Try
-            If mvarCube Is Nothing Then Exit Sub
-            'It's ok, just don't waste time adding the groups.
-            If mvarCube.KPIs Is Nothing Then Exit Sub
-            If mvarCube.KPIs.Count <= 0 Then Exit Sub
-
-            ' Group nodes are added before the root KPIs, so groups come first under MyNode.
-            If Not (mvarCube.KPIGroups Is Nothing) AndAlso mvarCube.KPIGroups.Count > 0 Then
-                AddKPIGroup(MyNode, CType(mvarCube.KPIGroups, KPIGroups))
-            End If
-
-            If Not (mvarCube.RootKPIs Is Nothing) AndAlso mvarCube.RootKPIs.Count > 0 Then
-                For Each MyKPI In mvarCube.RootKPIs
-                    ' Only KPIs with no parent go at the top level. Their children come in through
-                    ' the KPI branch.
-                    If MyKPI.ParentKPI Is Nothing Then
-                        AddKPI(MyNode, MyKPI)
-                    End If
-                Next
-            End If
-
-
-        Catch ex As Exception
-        End Try
-    End Sub
-    ''' <summary>
-    ''' Adds MyItem's child KPIs under MyNode, recursing one level per nesting depth.
-    ''' </summary>
-    Protected Overridable Sub AddKPIs(ByVal MyNode As TreeNode, ByRef MyItem As KPI)
-        Dim MyKPI As KPI
-        Dim ParentNode As TreeNode
-
-        Try
-
-            If Not (MyItem.KPIs Is Nothing) AndAlso MyItem.KPIs.Count > 0 Then
-                For Each MyKPI In MyItem.KPIs
-                    ParentNode = AddKPIParent(MyNode, MyKPI)
-                    ' The recursion happens only when the child has KPIs of its own, so leaf KPIs
-                    ' end the walk.
-                    If Not (MyKPI.KPIs Is Nothing) AndAlso MyKPI.KPIs.Count > 0 Then
-                        AddKPIs(ParentNode, MyKPI)
-                    End If
-                Next
-            End If
-
-        Catch ex As Exception
-        End Try
-    End Sub
 End Class
 End Namespace

@@ -42,8 +42,8 @@ Namespace Win.OLAP
                         ' A dimension is placed through its first hierarchy only. The other
                         ' hierarchies of the dimension are not looked at for the position check,
                         ' the Tags or the submenus.
-                        MyPos = GetPosition(MyParserBuilder, MyDimension.Hierarchies(0))
-                        If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                        MyPos = MyParserBuilder.IsItemPresent(MyDimension.Hierarchies(0))
+                        If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                             MakeEnabled(MenuAddToRows, True)
                             MakeEnabled(MenuAddToColumns, True)
                             MakeEnabled(MenuAddToFilter, True)
@@ -75,8 +75,8 @@ Namespace Win.OLAP
                     End If
 
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)
-                    MyPos = GetPosition(MyParserBuilder, CType(MyData, Cydalio.Connectors.Olap.Hierarchy))
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                    MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Hierarchy))
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                         MakeEnabled(MenuAddToRows, True)
                         MakeEnabled(MenuAddToColumns, True)
                         MakeEnabled(MenuAddToFilter, True)
@@ -144,8 +144,8 @@ Namespace Win.OLAP
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Level)
                     ' A level is checked through its hierarchy. If another level of the same
                     ' hierarchy is already on an axis, this level gets no menu.
-                    MyPos = GetPosition(MyParserBuilder, CType(MyData, Cydalio.Connectors.Olap.Level).Hierarchy)
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                    MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Level).Hierarchy)
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                         MakeEnabled(MenuAddToRows, True)
                         MakeEnabled(MenuAddToColumns, True)
                         MakeEnabled(MenuAddToFilter, True)
@@ -194,8 +194,8 @@ Namespace Win.OLAP
                     End If
 
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
-                    MyPos = GetPosition(MyParserBuilder, CType(MyData, Cydalio.Connectors.Olap.Member).Hierarchy)
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                    MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Member).Hierarchy)
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                         MakeEnabled(MenuAddToRows, True)
                         MakeEnabled(MenuAddToColumns, True)
                         MakeEnabled(MenuAddToFilter, True)
@@ -229,10 +229,10 @@ Namespace Win.OLAP
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.KPI)
                     Dim MyKPI As Cydalio.Connectors.Olap.KPI = CType(MyData, Cydalio.Connectors.Olap.KPI)
                     ' A KPI with no members, or a Nothing collection, leaves the menu empty.
-                    If MyKPI.Members Is Nothing Then
+                    If MyKPI.KPIMembers Is Nothing Then
                         Return
                     End If
-                    If MyKPI.Members.Count <= 0 Then
+                    If MyKPI.KPIMembers.Count <= 0 Then
                         Return
                     End If
 
@@ -243,10 +243,10 @@ Namespace Win.OLAP
                         Return
                     End If
 
-                    MyPos = GetPosition(MyParserBuilder, MyHierarchy)
+                    MyPos = MyParserBuilder.IsItemPresent(MyHierarchy)
                     ' Not yet placed: KPI members are listed under rows and columns. Filter is
                     ' still shown, but disabled and with an empty drop-down.
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                         MakeEnabled(MenuAddToRows, True)
                         MakeEnabled(MenuAddToColumns, True)
                         MakeEnabled(MenuAddToFilter, False)
@@ -260,13 +260,13 @@ Namespace Win.OLAP
                         PopupMenu.Items.Add(MenuAddToColumns)
                         PopupMenu.Items.Add(MenuAddToFilter)
 
-                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.Members
+                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.KPIMembers
                             myAdd = New ToolStripMenuItem(MyKPIMember.Name, Nothing, AddressOf OnMenuAddToRows)
                             myAdd.Tag = MyKPIMember
                             MenuAddToRows.DropDownItems.Add(myAdd)
                         Next
 
-                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.Members
+                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.KPIMembers
                             myAdd = New ToolStripMenuItem(MyKPIMember.Name, Nothing, AddressOf OnMenuAddToColumns)
                             myAdd.Tag = MyKPIMember
                             MenuAddToColumns.DropDownItems.Add(myAdd)
@@ -285,7 +285,7 @@ Namespace Win.OLAP
                         PopupMenu.Items.Add(MenuAddToColumns)
                         PopupMenu.Items.Add(MenuAddToFilter)
 
-                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.Members
+                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.KPIMembers
                             myAdd = New ToolStripMenuItem(MyKPIMember.Name, Nothing, AddressOf OnMenuAddToColumns)
                             myAdd.Tag = MyKPIMember
                             MenuAddToColumns.DropDownItems.Add(myAdd)
@@ -304,7 +304,7 @@ Namespace Win.OLAP
                         PopupMenu.Items.Add(MenuAddToColumns)
                         PopupMenu.Items.Add(MenuAddToFilter)
 
-                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.Members
+                        For Each MyKPIMember As Cydalio.Connectors.Olap.KPIMember In MyKPI.KPIMembers
                             myAdd = New ToolStripMenuItem(MyKPIMember.Name, Nothing, AddressOf OnMenuAddToRows)
                             myAdd.Tag = MyKPIMember
                             MenuAddToRows.DropDownItems.Add(myAdd)
@@ -314,8 +314,8 @@ Namespace Win.OLAP
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
                     ' A measure is placed through its Hierarchy. Once that hierarchy is on an
                     ' axis, no other measure gets a menu either.
-                    MyPos = GetPosition(MyParserBuilder, CType(MyData, Cydalio.Connectors.Olap.Measure).Hierarchy)
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.NotDefined Then
+                    MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Measure).Hierarchy)
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
                         MakeEnabled(MenuAddToRows, True)
                         MakeEnabled(MenuAddToColumns, True)
                         MakeEnabled(MenuAddToFilter, True)
@@ -357,7 +357,7 @@ Namespace Win.OLAP
                     PopupMenu.Items.Add(myAdd)
 
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.LevelProperty)
-                    GetPosition(MyParserBuilder, CType(MyData, Cydalio.Connectors.Olap.LevelProperty).Hierarchy)
+                    MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.LevelProperty).Hierarchy)
             End Select
 
         End Sub

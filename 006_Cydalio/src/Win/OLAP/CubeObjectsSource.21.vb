@@ -37,7 +37,7 @@ Namespace Win.OLAP
 
                 ' When the form is Nothing or does not implement ISuperToolTip, tooltips are
                 ' reported as off.
-                ParentForm = Utils.GetParentForm(Me)
+                ParentForm = Me.FindForm()
                 If Not ParentForm Is Nothing Then
                     ' GetInterface returns Nothing when the form's type does not implement the
                     ' interface. That is why the cast further down only runs after this check.
@@ -76,7 +76,7 @@ Namespace Win.OLAP
                 Dim TypeToCheck As Type = Nothing
                 Dim Result As C1.Win.C1SuperTooltip.C1SuperTooltip
 
-                ParentForm = Utils.GetParentForm(Me)
+                ParentForm = Me.FindForm()
                 If Not ParentForm Is Nothing Then
                     TypeToCheck = ParentForm.GetType.GetInterface(GetType(ISuperToolTip).FullName)
                 End If
@@ -112,7 +112,7 @@ Namespace Win.OLAP
             Get
                 Dim ParentForm As Form
                 Dim TypeToCheck As Type = Nothing
-                ParentForm = Utils.GetParentForm(Me)
+                ParentForm = Me.FindForm()
 
                 If Not ParentForm Is Nothing Then
                     TypeToCheck = ParentForm.GetType.GetInterface(GetType(ILicense).FullName)
@@ -126,9 +126,9 @@ Namespace Win.OLAP
                 End If
 
                 ' Without a form that implements ILicense, the level falls back to
-                ' LicenseEnum.TimerContol.
+                ' LicenseEnum.None.
                 If (ParentForm Is Nothing) OrElse (Not IsILicense) Then
-                    Return LicenseEnum.TimerContol
+                    Return LicenseEnum.None
                 End If
 
                 Dim lic As ILicense

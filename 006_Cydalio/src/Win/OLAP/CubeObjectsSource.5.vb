@@ -18,50 +18,6 @@ Partial Public Class CubeObjectsSource
 #End Region
 
 #Region "Initial State"
-    ''' <summary>
-    ''' Leaves the tree unchanged in the designer or when the license has expired. The tree is
-    ''' cleared only after both checks pass.
-    ''' </summary>
-    Public Overridable Sub InitialiseControlState()
-        If Me.DesignMode Then
-            Exit Sub
-        End If
-        If Me.LicenseExpired Then
-            Exit Sub
-        End If
-
-        Me.SelectedNode = Nothing
-        Me.Nodes.Clear()
-
-        ' With no cube the tree stays empty after the clear above.
-        If mvarCube Is Nothing Then
-            Exit Sub
-        End If
-
-        Me.BeginUpdate()
-
-#Region "Add Cubes"
-        ' The cube node is built only when none exists yet. Later calls reuse it with its existing
-        ' text and Tag.
-        If NodeCube Is Nothing Then
-            NodeCube = New TreeNode(mvarCube.Name, 34, 34)
-            NodeCube.Tag = mvarCube
-        End If
-
-        Prv_Populate(NodeCube)
-
-        ' In these modes the cube node is populated but not added as a root, so the tree shows no
-        ' cube node.
-        Select Case Me.ObjectsMode
-            Case eObjectsMode.Dimensions, eObjectsMode.Hierarchies, eObjectsMode.Levels, eObjectsMode.Members
-            Case Else
-                Me.Nodes.Add(NodeCube)
-        End Select
-#End Region
-
-        Me.EndUpdate()
-    End Sub
-
     Public Overridable Sub InitialiseControlState(ByVal MyCube As Cube)
         mvarCube = MyCube
 
@@ -83,14 +39,14 @@ Partial Public Class CubeObjectsSource
         mvarCube = MyHierarchy.Cube
 
         ' Other display modes leave the tooltip setting as it was.
-        Select Case Me.DimensionDisplayMode
+        Select Case Me.DisplayMode
             Case DimensionDisplayMode.Name, DimensionDisplayMode.Caption
                 Me.ShowDimensionUniqueNameAsTooltip = False
             Case DimensionDisplayMode.UniqueName
                 Me.ShowDimensionUniqueNameAsTooltip = True
         End Select
 
-        Prv_AddMembers(MyHierarchy)
+        AddMembers(MyHierarchy)
     End Sub
 
     Public Overridable Sub InitialiseControlState(ByVal MyLevel As Level)
@@ -106,7 +62,7 @@ Partial Public Class CubeObjectsSource
 
         Me.mvarCube = MyLevel.Cube
 
-        Select Case Me.DimensionDisplayMode
+        Select Case Me.DisplayMode
             Case DimensionDisplayMode.Name, DimensionDisplayMode.Caption
                 Me.ShowDimensionUniqueNameAsTooltip = False
             Case DimensionDisplayMode.UniqueName
@@ -132,7 +88,7 @@ Partial Public Class CubeObjectsSource
 
         mvarCube = MyCube
 
-        Select Case Me.DimensionDisplayMode
+        Select Case Me.DisplayMode
             Case DimensionDisplayMode.Name, DimensionDisplayMode.Caption
                 Me.ShowDimensionUniqueNameAsTooltip = False
             Case DimensionDisplayMode.UniqueName
@@ -147,8 +103,8 @@ Partial Public Class CubeObjectsSource
             ' EndUpdate still runs.
             Try
                 For Each Member As Member In MyMembers
-                    ' Members without a parent get a different image from members that have one.
-                    If IsNothing(Member.Parent) Then
+                    ' Members of the top level get a different image from the members below them.
+                    If Member.LevelDepth = 0 Then
                         NodeCube = New TreeNode(Member.Name, 82, 82)
                     Else
                         NodeCube = New TreeNode(Member.Name, 84, 84)

@@ -78,6 +78,9 @@ Public Enum DimensionDisplayMode
     Dimensions
     MeasuresAndKPIs
     Cube
+    Name
+    Caption
+    UniqueName
 End Enum
 
 ''' -----------------------------------------------------------------------------

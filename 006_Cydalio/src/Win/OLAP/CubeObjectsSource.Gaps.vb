@@ -1,0 +1,154 @@
+Imports Cydalio.Connectors.Olap
+
+Namespace Win.OLAP
+    ' Members of CubeObjectsSource that its pieces use and that no file holds: written from
+    ' their callers.
+    Partial Public Class CubeObjectsSource
+
+        ' The popup menu is emptied before it is filled for the clicked object.
+        Protected Sub ClearPopupMenu()
+            Me.PopupMenu.Items.Clear()
+        End Sub
+
+        Protected Sub MakeEnabled(ByVal MyItem As ToolStripItem, ByVal MyEnabled As Boolean)
+            MyItem.Enabled = MyEnabled
+        End Sub
+
+
+        ' The tree shows nothing while the hosting form grants no licence.
+        Protected ReadOnly Property LicenseExpired As Boolean
+            Get
+                Return Me.License = Cydalio.Common.Constants.LicenseEnum.None
+            End Get
+        End Property
+
+
+        ' Shows a dimension's unique name as its node's tooltip (set by the display mode).
+        Public Property ShowDimensionUniqueNameAsTooltip As Boolean
+
+        ''' <summary>
+        ''' The whole cube: a cube node holding its dimensions (each with its hierarchies and
+        ''' levels) and its measures. The tree stays empty without a cube or a licence.
+        ''' </summary>
+        Public Overridable Sub InitialiseControlState()
+            If Me.DesignMode OrElse Me.LicenseExpired Then Exit Sub
+            Me.SelectedNode = Nothing
+            Me.Nodes.Clear()
+            If mvarCube Is Nothing Then Exit Sub
+            Me.BeginUpdate()
+            NodeCube = New TreeNode(mvarCube.Name, 34, 34)
+            NodeCube.Tag = mvarCube
+            For Each MyDimension As Dimension In mvarCube.Dimensions
+                If Not MyDimension.IsMeasureDimension Then NodeCube.Nodes.Add(NewDimensionNode(MyDimension))
+            Next
+            Dim MyMeasuresNode As New TreeNode("Measures", 46, 46)
+            LoadMeasureNodes(MyMeasuresNode)
+            NodeCube.Nodes.Add(MyMeasuresNode)
+            Me.Nodes.Add(NodeCube)
+            Me.EndUpdate()
+        End Sub
+
+        ''' <summary>
+        ''' One measure group: its measures in the measure modes, the cube's named sets in the
+        ''' named set mode, else the dimensions it is used with.
+        ''' </summary>
+        Public Overridable Sub InitialiseControlState(ByVal MyMeasureGroup As MeasureGroup)
+            If Me.IsDisposed OrElse mvarCube Is Nothing OrElse MyMeasureGroup Is Nothing Then Exit Sub
+            Me.BeginUpdate()
+            Me.Nodes.Clear()
+            Select Case Me.DisplayMode
+                Case DimensionDisplayMode.Measures, DimensionDisplayMode.MeasuresAndKPIs
+                    Dim MyGroupNode As New TreeNode(MyMeasureGroup.Name, 79, 79)
+                    MyGroupNode.Tag = MyMeasureGroup
+                    LoadMeasureNodes(MyGroupNode)
+                    Me.Nodes.Add(MyGroupNode)
+                Case DimensionDisplayMode.NamedSets
+                    NodeNamedSets = New TreeNode("Named Sets", 92, 92)
+                    LoadNamedSetNodes(NodeNamedSets)
+                    Me.Nodes.Add(NodeNamedSets)
+                Case Else
+                    If MyMeasureGroup.Dimensions IsNot Nothing Then
+                        For Each MyDimension As Dimension In MyMeasureGroup.Dimensions
+                            Me.Nodes.Add(NewDimensionNode(MyDimension))
+                        Next
+                    End If
+            End Select
+            Me.EndUpdate()
+        End Sub
+
+        ''' <summary>
+        ''' Several measure groups: a node for each, holding its measures.
+        ''' </summary>
+        Public Overridable Sub InitialiseControlState(ByVal MyMeasureGroups As Cydalio.Connectors.Olap.MeasureGroups)
+            If Me.DesignMode OrElse Me.IsDisposed OrElse MyMeasureGroups Is Nothing Then Exit Sub
+            Me.BeginUpdate()
+            Me.Nodes.Clear()
+            For Each MyMeasureGroup As MeasureGroup In MyMeasureGroups
+                Dim MyGroupNode As New TreeNode(MyMeasureGroup.Name, 79, 79)
+                MyGroupNode.Tag = MyMeasureGroup
+                LoadMeasureNodes(MyGroupNode)
+                Me.Nodes.Add(MyGroupNode)
+            Next
+            Me.EndUpdate()
+        End Sub
+
+        Private Function NewDimensionNode(ByVal MyDimension As Dimension) As TreeNode
+            Dim MyImage As Integer = If(MyDimension.IsTimeDimension, 52, 50)
+            Dim MyNode As New TreeNode(MyDimension.Name, MyImage, MyImage)
+            MyNode.Tag = MyDimension
+            If ShowDimensionUniqueNameAsTooltip Then MyNode.ToolTipText = MyDimension.UniqueName
+            LoadHierarchyNodes(MyNode)
+            Return MyNode
+        End Function
+
+        ''' <summary>
+        ''' The hierarchies of the node's dimension, each holding its levels.
+        ''' </summary>
+        Protected Sub LoadHierarchyNodes(ByVal MyNode As TreeNode)
+            If MyNode Is Nothing OrElse Not TypeOf MyNode.Tag Is Dimension Then Exit Sub
+            MyNode.Nodes.Clear()
+            For Each MyHierarchy As Hierarchy In CType(MyNode.Tag, Dimension).Hierarchies
+                Dim MyHierarchyNode As New TreeNode(MyHierarchy.Name, 57, 57)
+                MyHierarchyNode.Tag = MyHierarchy
+                For Each MyLevel As Level In MyHierarchy.Levels
+                    Dim MyLevelNode As New TreeNode(MyLevel.Name, 58, 58)
+                    MyLevelNode.Tag = MyLevel
+                    MyHierarchyNode.Nodes.Add(MyLevelNode)
+                Next
+                MyNode.Nodes.Add(MyHierarchyNode)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The measures of the node's measure group, or of the cube when the node holds none;
+        ''' calculated measures take their own image.
+        ''' </summary>
+        Protected Sub LoadMeasureNodes(ByVal MyNode As TreeNode)
+            If MyNode Is Nothing OrElse mvarCube Is Nothing Then Exit Sub
+            Dim MyMeasures As Measures = If(TypeOf MyNode.Tag Is MeasureGroup, CType(MyNode.Tag, MeasureGroup).Measures, mvarCube.Measures)
+            MyNode.Nodes.Clear()
+            If MyMeasures Is Nothing Then Exit Sub
+            For Each MyMeasure As Measure In MyMeasures
+                Dim MyImage As Integer = If(String.IsNullOrEmpty(MyMeasure.Expression), 77, 78)
+                Dim MyMeasureNode As New TreeNode(MyMeasure.ToString(), MyImage, MyImage)
+                MyMeasureNode.Tag = MyMeasure
+                MyNode.Nodes.Add(MyMeasureNode)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The cube's named sets.
+        ''' </summary>
+        Protected Sub LoadNamedSetNodes(ByVal MyNode As TreeNode)
+            If MyNode Is Nothing OrElse mvarCube Is Nothing Then Exit Sub
+            MyNode.Nodes.Clear()
+            MyNode.Tag = mvarCube.NamedSets(False)
+            For Each MyNamedSet As NamedSet In mvarCube.NamedSets(False)
+                Dim MySetNode As New TreeNode(MyNamedSet.ToString(), 92, 92)
+                MySetNode.Tag = MyNamedSet
+                MyNode.Nodes.Add(MySetNode)
+            Next
+        End Sub
+
+    End Class
+End Namespace
