@@ -47,7 +47,7 @@ Partial Public Class AdomdPivotGraph
             ' change needs mvarPivotGraphData to be set already.
             If mvarGraph2dType <> value Then
                 mvarGraph2dType = value
-                mvarPivotGraphData.UpdatePivotGraph(Me)
+                Me.SetStylesForGraph()
             End If
         End Set
     End Property

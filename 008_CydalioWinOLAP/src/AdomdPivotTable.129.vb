@@ -15,17 +15,17 @@ Inherits PivotTable
 
     Public Overrides Sub RefreshQuery()
 
-        If InHistory Then
+        If IsHistoryOn Then
 
             ' An empty history leaves everything untouched, including the history flag.
-            If History.Count <= 0 Then Exit Sub
+            If PivotHistories.Count <= 0 Then Exit Sub
 
             mvarHistoryOn = False
 
             Try
                 'Goto end of list
-                Dim intPosition As Integer = History.Count - 1
-                Dim h As PivotHistory = History(intPosition)
+                Dim intPosition As Integer = PivotHistories.Count - 1
+                Dim h As PivotHistory = PivotHistories(intPosition)
                 If h Is Nothing Then
                     '---------------------------------------------------------
                     'Something has gone wrong 
@@ -36,7 +36,7 @@ Inherits PivotTable
                     mvarHistoryOn = True 'Turn history off
                     Exit Sub
                 Else
-                    If h.State Is Nothing Then
+                    If h.Tag Is Nothing Then
                         mvarHistoryOn = True 'Turn history off
                         Exit Sub
                     Else
@@ -47,11 +47,11 @@ Inherits PivotTable
                         ' The comparison is True only when the stored state's exact type is
                         ' ParserBuilder, because blnPerformQuery is always True here; a derived
                         ' type falls to the Else branch.
-                        If blnPerformQuery = (h.State.GetType Is GetType(ParserBuilder)) Then
-                            Dim p As ParserBuilder = h.State
+                        If blnPerformQuery = (h.Tag.GetType Is GetType(ParserBuilder)) Then
+                            Dim p As ParserBuilder = h.Tag
                             If Not h.DataSource Is Nothing Then mvarDataSource = h.DataSource
-                            mvarParserBuilder = p.Copy(True)
-                            Dim str As String = mvarParserBuilder.DefinitionScript
+                            mvarParserBuilder = p.Clone(True)
+                            Dim str As String = CStr(mvarParserBuilder)
                             ' A blank or whitespace-only definition script skips execution and
                             ' leaves the current grid as it is.
                             If Not String.IsNullOrWhiteSpace(str) Then
@@ -80,10 +80,10 @@ Inherits PivotTable
     Public Overrides ReadOnly Property IsExecuting() As Boolean
         Get
             Try
-                If Not thrQuery Is Nothing Then
+                If Not mvarAdomdMDXResult Is Nothing Then
                     ' IsAlive is False once the query thread has ended, so a finished query counts
                     ' as not executing.
-                    If thrQuery.IsAlive Then
+                    If mvarAdomdMDXResult.IsBusy Then
                         Return True
                     Else
                         Exit Try
@@ -105,10 +105,10 @@ Inherits PivotTable
 
     Public Overrides Sub CancelQuery()
         Try
-            If Not thrQuery Is Nothing Then
+            If Not mvarAdomdMDXResult Is Nothing Then
                 ' Aborting raises a ThreadAbortException inside the query thread; any exception
                 ' here resets the pivot table.
-                thrQuery.Abort()
+                mvarAdomdMDXResult.CancelQuery()
             Else
                 Exit Sub
             End If

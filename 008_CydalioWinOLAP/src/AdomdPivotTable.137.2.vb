@@ -289,12 +289,6 @@ Partial Public Class AdomdPivotTable
         Return DirectCast(b, Cydalio.Connectors.Olap.Hierarchy).IsMeasureHierarchy
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function CallExtractDimensionMembers(b As Object, c As Object) As Object
-        ' Unlike the PivotTable casts elsewhere here, b must be an AdomdPivotTable. Any other
-        ' PivotTable subclass throws InvalidCastException.
-        Return DirectCast(b, AdomdPivotTable).ExtractDimensionMembers(DirectCast(c, Cydalio.Connectors.Olap.Hierarchy))
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetIconSetIconSetFormatting(b As Object) As Object

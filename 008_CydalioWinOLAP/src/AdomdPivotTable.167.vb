@@ -45,7 +45,7 @@ Partial Public Class AdomdPivotTable
                 xInfo = xInfo & "<table>"
                 xRowST = "<tr><td><parm>@PropertyName</parm></td><td><b><parm>@PropertyValue</parm></b></td></tr>"
                 xRowST = Replace(xRowST, "@PropertyName", "Last Data Update", 1, -1, CompareMethod.Binary)
-                xRowST = Replace(xRowST, "@PropertyValue", Me.Cube.LastUpdate, 1, -1, CompareMethod.Binary)
+                xRowST = Replace(xRowST, "@PropertyValue", Me.Cube.LastUpdated, 1, -1, CompareMethod.Binary)
                 xInfo = xInfo & xRowST
                 xInfo = xInfo & "</table>"
                 Return xInfo
@@ -118,35 +118,35 @@ Partial Public Class AdomdPivotTable
 
         ' Cleared first so the source's items replace the current ones instead of adding to them.
         Me.PivotStyles.Clear()
-        Me.CubeProperties.Clear()
+        Me.PivotProperties.Clear()
         Me.PivotMeasures.Clear()
 
         xIsCorect = MySource.PivotStyles IsNot Nothing AndAlso MySource.PivotStyles.Count > 0
         If xIsCorect Then
             For Each xPivotStyle In MySource.PivotStyles
-                Me.PivotStyles.Add(CloneStyle(xPivotStyle))
+                Me.PivotStyles.Add(xPivotStyle.Clone())
             Next
         End If
 
-        xIsCorect = MySource.CubeProperties.Count > 0
+        xIsCorect = MySource.PivotProperties.Count > 0
         If xIsCorect Then
-            For Each xPivotProperty In MySource.CubeProperties
-                Me.CubeProperties.Add(CloneProperty(xPivotProperty))
+            For Each xPivotProperty In MySource.PivotProperties
+                Me.PivotProperties.Add(xPivotProperty.Clone())
             Next
         End If
 
         xIsCorect = MySource.PivotMeasures IsNot Nothing AndAlso MySource.PivotMeasures.Count > 0
         If xIsCorect Then
             For Each xPivotMeasure In MySource.PivotData.PivotMeasures
-                Me.PivotMeasures.Add(CloneMeasure(xPivotMeasure))
+                Me.PivotMeasures.Add(xPivotMeasure.Clone())
             Next
         End If
 
-        mvarDataSource = MySource.DataSource
+        mvarDataSource = MySource.mvarDataSource
         ' Cloned so that later edits to the source do not change this table.
         mvarPivotData = CType(MySource.PivotData.Clone, PivotData)
         mvarParserBuilder = CType(MySource.ParserBuilder.Clone(True), ParserBuilder)
-        xConnectionString = mvarParserBuilder.ConnectionString
+        xConnectionString = CStr(mvarParserBuilder)
 
         ' With no connection string, the copied settings remain, but no query is run.
         xIsCorect = Not String.IsNullOrEmpty(xConnectionString)

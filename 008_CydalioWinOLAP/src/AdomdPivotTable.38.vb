@@ -38,8 +38,8 @@ Partial Public Class AdomdPivotTable
                     Dim PivotGraphQueryUniqueName2 As String = String.Empty
                     Dim PivotGraphQueryPanelID As String = String.Empty
                     ' The chart type is not stored in the XML, so every restored chart starts
-                    ' as Original.
-                    Dim PivotGraphQueryUniqueNameType As CurrentMemberGraphType = CurrentMemberGraphType.Original
+                    ' as a PowerGraph.
+                    Dim PivotGraphQueryUniqueNameType As CurrentMemberGraphType = CurrentMemberGraphType.PowerGraph
 
                     Dim MyPivotGraphQuery As PivotGraphQuery
                     Dim PivotGraphQueryPivotGraphSetting As PivotGraphSetting
@@ -85,7 +85,7 @@ Partial Public Class AdomdPivotTable
                         PivotGraphQueryPivotGraphSetting = New PivotGraphSetting
                         ' Settings are attached only when Load returns True. A failed load
                         ' drops them but still keeps the chart.
-                        If PivotGraphQueryPivotGraphSetting.Load(PivotGraphQueryPivotGraphSettingXMLElement) Then
+                        If PivotGraphQueryPivotGraphSetting.ParserXMLNode(PivotGraphQueryPivotGraphSettingXMLElement) Then
                             MyPivotGraphQuery.PivotGraphSetting = PivotGraphQueryPivotGraphSetting
                         End If
                     End If
@@ -139,7 +139,7 @@ Partial Public Class AdomdPivotTable
                     PivotGraph3DSettingXMLElement = CType(PivotGraphNode.SelectSingleNode(GetType(PivotGraph3DSetting).Name()), XmlElement)
                     If Not PivotGraph3DSettingXMLElement Is Nothing Then
                         MyPivotGraph3DSetting = New PivotGraph3DSetting
-                        If MyPivotGraph3DSetting.Load(PivotGraph3DSettingXMLElement) Then
+                        If MyPivotGraph3DSetting.ParserXMLNode(PivotGraph3DSettingXMLElement) Then
                             MyPivotGraph3DQuery.PivotGraph3DSetting = MyPivotGraph3DSetting
                         End If
                     End If

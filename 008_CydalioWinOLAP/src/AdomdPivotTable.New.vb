@@ -3,14 +3,12 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' A panel read back from a report file: the query gives the data source, the usage mode, the
-    ''' layout and what the panel kept (properties, show modes, sparklines, graphs).
+    ''' layout and what the panel kept (sparklines, graphs).
     ''' </summary>
     Private Sub New(ByVal MyQuery As Cydalio.Solutions.PivotQuery)
         MyBase.New(MyQuery.DataSource)
         mvarUsageMode = MyQuery.QueryUsageMode
         Me.ParseQuery(MyQuery)
-        Me.ParsePivotProperties(MyQuery)
-        Me.ParsePivotShowModes(MyQuery)
         Me.ParseSparklines(MyQuery)
         Me.ParsePivotGraphs(MyQuery)
     End Sub

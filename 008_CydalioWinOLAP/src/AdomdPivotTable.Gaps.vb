@@ -1,0 +1,242 @@
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+    ''' <summary>
+    ''' After a failed refresh, state check or cancel: the table is no longer busy and has no
+    ''' result to display.
+    ''' </summary>
+    Private Sub ResetPivotTable()
+        mvarIsDisplayAvailable = False
+        Me.IsBusy = False
+    End Sub
+
+#Region " Execute "
+
+    ''' <summary>Runs the table's own query: the parser builder's MDX, else the pivot data's.</summary>
+    Public NotOverridable Overrides Sub ExecuteQuery()
+        Dim MyMdxCommand As String = String.Empty
+        If mvarParserBuilder IsNot Nothing Then MyMdxCommand = CStr(mvarParserBuilder)
+        If String.IsNullOrEmpty(MyMdxCommand) AndAlso mvarPivotData IsNot Nothing Then MyMdxCommand = mvarPivotData.OrginalMdx
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+    ''' <summary>Takes the builder (and the pivot data of its MDX), then runs it.</summary>
+    Public Overrides Sub ExecuteQuery(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder)
+        Me.ParseParserBuilder(MyParserBuilder)
+        Me.ExecuteQuery()
+    End Sub
+
+    ''' <summary>The result of the query ExecuteQuery started: its cell set is kept and shown.</summary>
+    Private Sub OnAdomdMDXResult_ExecuteComplete(ByRef MyCPAsynQuery As Cydalio.Connectors.Olap.IMDXResult) Handles mvarAdomdMDXResult.ExecuteComplete
+        Me.IsBusy = False
+        If MyCPAsynQuery Is Nothing OrElse MyCPAsynQuery.IsCancelled Then Exit Sub
+        Me.OnExecutionCompleted(TryCast(MyCPAsynQuery.Result, Microsoft.AnalysisServices.AdomdClient.CellSet), MyCPAsynQuery.LastError, MyCPAsynQuery.IsInternalQuery, MyCPAsynQuery.Rebuild)
+        If mvarIsDisplayAvailable Then Me.DisplayResults(MyCPAsynQuery.IsInternalQuery)
+    End Sub
+
+    ''' <summary>Keeps the cell set; a query without one reports its error instead.</summary>
+    Private Overloads Sub OnExecutionCompleted(ByVal MyCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet, ByVal MyLastError As Cydalio.Common.ErrorInfo.ApplicationError, ByVal MyIsInternalQuery As Boolean, ByVal MyRebuild As Boolean)
+        mvarIsDisplayAvailable = False
+        If MyCellSet Is Nothing Then
+            Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionError, MyLastError)
+            Exit Sub
+        End If
+        Me.OnPropertyChanged(Me, PivotTableEvents.ExtractingCellSet, Nothing)
+        mvarCellSet = MyCellSet
+        Me.OnPropertyChanged(Me, PivotTableEvents.ExtractedCellSet, Nothing)
+        mvarIsDisplayAvailable = MyCellSet.Axes.Count > 0
+        Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionCompleted, Nothing)
+    End Sub
+
+#End Region
+
+#Region " Display "
+
+    Protected NotOverridable Overrides Sub DisplayResultsPivot(Optional ByVal IsInternalQuery As Boolean = False)
+        Me.DisplayCellSet()
+    End Sub
+
+    Protected NotOverridable Overrides Sub DisplayResultsSimple(Optional ByVal IsInternalQuery As Boolean = False)
+        Me.DisplayCellSet()
+    End Sub
+
+    Protected NotOverridable Overrides Sub DisplayResultsTable(Optional ByVal IsInternalQuery As Boolean = False)
+        Me.DisplayCellSet()
+    End Sub
+
+    ''' <summary>
+    ''' Lays the cell set out on the grid: one fixed row for each member of a column tuple (the
+    ''' column headers), one fixed column for each member of a row tuple (the row headers), the
+    ''' row levels' names in the corner, and each cell's formatted value where its row and column
+    ''' meet.
+    ''' </summary>
+    Private Sub DisplayCellSet()
+        If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
+        Dim MyColumnAxis As Microsoft.AnalysisServices.AdomdClient.Axis = mvarCellSet.Axes(0)
+        Dim MyRowAxis As Microsoft.AnalysisServices.AdomdClient.Axis = Nothing
+        If mvarCellSet.Axes.Count > 1 Then MyRowAxis = mvarCellSet.Axes(1)
+        Dim MyColumnCount As Integer = MyColumnAxis.Positions.Count
+        Dim MyRowCount As Integer = If(MyRowAxis Is Nothing, 1, MyRowAxis.Positions.Count)
+        Dim MyHeaderRows As Integer = If(MyColumnCount > 0, MyColumnAxis.Positions(0).Members.Count, 0)
+        Dim MyHeaderColumns As Integer = If(MyRowAxis IsNot Nothing AndAlso MyRowCount > 0, MyRowAxis.Positions(0).Members.Count, 0)
+
+        Me.OnPropertyChanged(Me, PivotTableEvents.DisplayingCellset, Nothing)
+        Me.BeginUpdate()
+        Try
+            Me.Clear()
+            Me.Rows.Count = MyHeaderRows + MyRowCount
+            Me.Cols.Count = MyHeaderColumns + MyColumnCount
+            Me.Rows.Fixed = MyHeaderRows
+            Me.Cols.Fixed = MyHeaderColumns
+            mvarStartRow = MyHeaderRows
+            mvarStartColumn = MyHeaderColumns
+            For MyColumn As Integer = 0 To MyColumnCount - 1
+                Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyColumnAxis.Positions(MyColumn).Members
+                For MyLevel As Integer = 0 To MyMembers.Count - 1
+                    Me(MyLevel, MyHeaderColumns + MyColumn) = MyMembers(MyLevel).Caption
+                Next
+            Next
+            For MyRow As Integer = 0 To If(MyRowAxis Is Nothing, 0, MyRowCount) - 1
+                Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyRowAxis.Positions(MyRow).Members
+                For MyLevel As Integer = 0 To MyMembers.Count - 1
+                    Me(MyHeaderRows + MyRow, MyLevel) = MyMembers(MyLevel).Caption
+                    If MyRow = 0 AndAlso MyHeaderRows > 0 Then Me(MyHeaderRows - 1, MyLevel) = MyMembers(MyLevel).ParentLevel.Caption
+                Next
+            Next
+            For MyRow As Integer = 0 To MyRowCount - 1
+                For MyColumn As Integer = 0 To MyColumnCount - 1
+                    Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(MyRowAxis Is Nothing, mvarCellSet.Cells(MyColumn), mvarCellSet.Cells(MyColumn, MyRow))
+                    Me(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn) = If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue)
+                Next
+            Next
+        Finally
+            Me.EndUpdate()
+        End Try
+        Me.OnPropertyChanged(Me, PivotTableEvents.DisplayedCellset, Nothing)
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Fills the measure's data with its values in the cell set (every cell when no axis holds a
+    ''' measure member, else the cells whose tuple holds this measure) and computes its statistics.
+    ''' </summary>
+    Public Overrides Sub PrepareDescriptiveStatistics(ByRef MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure)
+        If MyPivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
+        Dim MyColumnCount As Integer = mvarCellSet.Axes(0).Positions.Count
+        Dim MyRowCount As Integer = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Axes(1).Positions.Count, 1)
+        MyPivotMeasure.PrepareData(MyRowCount, MyColumnCount)
+        For MyRow As Integer = 0 To MyRowCount - 1
+            For MyColumn As Integer = 0 To MyColumnCount - 1
+                If Not Me.IsCellOfMeasure(MyRow, MyColumn, MyPivotMeasure) Then Continue For
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn, MyRow), mvarCellSet.Cells(MyColumn))
+                If MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value) Then MyPivotMeasure.Data.SetValue(CDbl(MyCell.Value), MyRow + 1, MyColumn + 1)
+            Next
+        Next
+        MyPivotMeasure.PrepareDescriptiveStatistics()
+    End Sub
+
+    Private Function IsCellOfMeasure(ByVal MyRow As Integer, ByVal MyColumn As Integer, ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Boolean
+        Dim MyFound As Boolean = False
+        For MyAxis As Integer = 0 To Math.Min(mvarCellSet.Axes.Count, 2) - 1
+            For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In mvarCellSet.Axes(MyAxis).Positions(If(MyAxis = 0, MyColumn, MyRow)).Members
+                If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then
+                    If String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name) Then Return True
+                    MyFound = True
+                End If
+            Next
+        Next
+        Return Not MyFound
+    End Function
+
+    ''' <summary>Writes the table's query into the report file's query: the MDX its parser builder gives.</summary>
+    Public Overrides Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
+        Dim MyPivotQuery As Cydalio.Solutions.PivotQuery = TryCast(MySource, Cydalio.Solutions.PivotQuery)
+        If MyPivotQuery Is Nothing Then Exit Sub
+        If mvarParserBuilder IsNot Nothing Then MyPivotQuery.CurrentMdx = CStr(mvarParserBuilder)
+    End Sub
+
+    ''' <summary>Reads the layout a report file's query holds: its MDX gives the parser builder's cube and the pivot data.</summary>
+    Private Function ParseQuery(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery) As Boolean
+        If Me.Cube Is Nothing Then Return False
+        Dim MyMdxCommand As String = MyPivotQuery.CurrentMdx
+        If String.IsNullOrEmpty(MyMdxCommand) Then MyMdxCommand = MyPivotQuery.OrginalMdx
+        If String.IsNullOrEmpty(MyMdxCommand) Then Return False
+        mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(Me.Cube)
+        mvarPivotData = New Cydalio.Olap.Data.PivotData(Me.Cube, MyMdxCommand, False)
+        Return True
+    End Function
+
+    ''' <summary>Moves the table's query onto another data source's cube and runs it there.</summary>
+    Public Overrides Sub ChangeDataSource(ByVal MyDataSource As Cydalio.Solutions.DataSource)
+        If MyDataSource Is Nothing OrElse MyDataSource.Cube Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyParserBuilder As Cydalio.OlapParser.ParserBuilder = mvarParserBuilder.Clone(MyDataSource.Cube, True)
+        Dim MyMdxCommand As String = CStr(MyParserBuilder)
+        If String.IsNullOrEmpty(MyMdxCommand) Then Exit Sub
+        mvarDataSource = MyDataSource
+        mvarParserBuilder = MyParserBuilder
+        If mvarPivotData IsNot Nothing Then mvarPivotData.ChangeCube(MyDataSource.Cube)
+        Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+    ''' <summary>The cell set as a smart table: one column per header level and column position, one row per row position.</summary>
+    Public Overrides Function GetSmartTableFromCellset(Optional ByVal MyIncludeMeta As Boolean = True) As Cydalio.Olap.Data.SmartTable
+        Dim MySmartTable As New Cydalio.Olap.Data.SmartTable()
+        If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Return MySmartTable
+        If MyIncludeMeta AndAlso mvarParserBuilder IsNot Nothing Then MySmartTable.CurrentMdx = CStr(mvarParserBuilder)
+        For MyColumn As Integer = 0 To Me.Cols.Count - 1
+            Dim MySmartColumn As New Cydalio.Olap.Data.SmartColumn()
+            MySmartColumn.ColumnName = CStr(Me(Math.Max(Me.Rows.Fixed - 1, 0), MyColumn))
+            MySmartTable.SmartColumns.Add(MySmartColumn)
+        Next
+        For MyRow As Integer = Me.Rows.Fixed To Me.Rows.Count - 1
+            Dim MyValues(Me.Cols.Count - 1) As Object
+            For MyColumn As Integer = 0 To Me.Cols.Count - 1
+                MyValues(MyColumn) = Me(MyRow, MyColumn)
+            Next
+            MySmartTable.SmartRows.Add(MyValues)
+        Next
+        Return MySmartTable
+    End Function
+
+    ''' <summary>A graph of the table's measures with the given settings, owned by this table.</summary>
+    Public Overrides Function GetPivotGraph(ByVal MyPivotGraphSetting As Cydalio.Common.Graph.PivotGraphSetting, ByVal MyPrimaryMeasures As Cydalio.Olap.Data.PivotMeasures, ByVal MySecondaryMeasures As Cydalio.Olap.Data.PivotMeasures) As PivotGraph
+        Dim MyPivotGraph As New AdomdPivotGraph(Me, Cydalio.Solutions.CurrentMemberGraphType.MultipleDataSerie)
+        If MyPivotGraphSetting IsNot Nothing Then MyPivotGraph.PivotGraphSetting = MyPivotGraphSetting
+        Return MyPivotGraph
+    End Function
+
+    ''' <summary>
+    ''' Writes the grid as a Reporting Services report definition (RDL): one text box for each
+    ''' cell, placed at the cell's row and column, holding the cell's text.
+    ''' </summary>
+    Public Overrides Sub OnExporttoReportingServices(ByRef MyStream As System.IO.MemoryStream)
+        If MyStream Is Nothing Then MyStream = New System.IO.MemoryStream()
+        Const MyCellWidth As Double = 1.0, MyCellHeight As Double = 0.25
+        Dim MySettings As New System.Xml.XmlWriterSettings()
+        MySettings.Indent = True
+        Using MyWriter As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(MyStream, MySettings)
+            MyWriter.WriteStartElement("Report", "http://schemas.microsoft.com/sqlserver/reporting/2005/01/reportdefinition")
+            MyWriter.WriteElementString("Width", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", Me.Cols.Count * MyCellWidth))
+            MyWriter.WriteStartElement("Body")
+            MyWriter.WriteElementString("Height", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", Me.Rows.Count * MyCellHeight))
+            MyWriter.WriteStartElement("ReportItems")
+            For MyRow As Integer = 0 To Me.Rows.Count - 1
+                For MyColumn As Integer = 0 To Me.Cols.Count - 1
+                    MyWriter.WriteStartElement("Textbox")
+                    MyWriter.WriteAttributeString("Name", String.Format("Cell_{0}_{1}", MyRow, MyColumn))
+                    MyWriter.WriteElementString("Top", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", MyRow * MyCellHeight))
+                    MyWriter.WriteElementString("Left", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", MyColumn * MyCellWidth))
+                    MyWriter.WriteElementString("Height", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", MyCellHeight))
+                    MyWriter.WriteElementString("Width", String.Format(Globalization.CultureInfo.InvariantCulture, "{0}in", MyCellWidth))
+                    MyWriter.WriteElementString("Value", Me.GetDataDisplay(MyRow, MyColumn))
+                    MyWriter.WriteEndElement()
+                Next
+            Next
+            MyWriter.WriteEndElement()
+            MyWriter.WriteEndElement()
+            MyWriter.WriteEndElement()
+        End Using
+    End Sub
+
+End Class
