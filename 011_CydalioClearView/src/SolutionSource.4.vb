@@ -149,14 +149,14 @@ Partial Public Class SolutionSource
 #Region "Private procedures"
     Private Sub AddDataSources(MySolution As Solution, MySolutionNode As TreeNode)
         ' A solution with no data source folder gets no "Data sources" node.
-        If MySolution.DataSourceFolder Is Nothing Then Exit Sub
+        If MySolution.DataSourceClient Is Nothing Then Exit Sub
 
-        Dim MyNodes As DataSources = MySolution.DataSourceFolder.DataSources
+        Dim MyNodes As DataSources = MySolution.DataSourceClient.DataSources
         Dim MyNode As TreeNode = New TreeNode("Data sources")
         MyNode.ImageIndex = 9
         MyNode.SelectedImageIndex = 9
 
-        MyNode.Tag = MySolution.DataSourceFolder
+        MyNode.Tag = MySolution.DataSourceClient
 
         MySolutionNode.Nodes.Add(MyNode)
 
@@ -175,7 +175,7 @@ Partial Public Class SolutionSource
         Dim MyNode As TreeNode = Nothing
 
         If RootFolder IsNot Nothing Then
-            MyNode = New TreeNode(RootFolder.FolderName)
+            MyNode = New TreeNode(RootFolder.DisplayName)
 
             MyNode.ImageIndex = 9
             MyNode.SelectedImageIndex = 9

@@ -221,9 +221,9 @@ Partial Public Class SolutionSource
         End If
 
         ' The duplicate checks are skipped when nothing is registered yet.
-        If SolutionClient.RegisteredSolutions IsNot Nothing AndAlso SolutionClient.RegisteredSolutions.Count > 0 Then
+        If SolutionClient.Solutions IsNot Nothing AndAlso SolutionClient.Solutions.Count > 0 Then
 
-            If Not SolutionClient.RegisteredSolutions.Find(sSolutionPath) Is Nothing Then
+            If Not SolutionClient.Solutions.Item(sSolutionPath) Is Nothing Then
                 Dim sMsg1 As String = ""
                 sMsg1 = "Cannot add solution" & vbCr
                 sMsg1 = sMsg1 & "Solution location already registered." & vbCr
@@ -231,7 +231,7 @@ Partial Public Class SolutionSource
                 Return
             End If
 
-            For Each ASavedSolution As Solution In SolutionClient.RegisteredSolutions
+            For Each ASavedSolution As Solution In SolutionClient.Solutions
 
                 ' Check to see if the path belongs to a registered solution
                 If sSolutionPath.Equals(ASavedSolution.DisplayLocation) Then

@@ -48,9 +48,9 @@ Partial Public Class SolutionSource
 
         ' The code looks up the location only when there are items, and treats any non-Nothing
         ' entry as already registered.
-        result = (SolutionClient.Items IsNot Nothing) AndAlso (SolutionClient.Items.Count > 0)
+        result = (SolutionClient.Solutions IsNot Nothing) AndAlso (SolutionClient.Solutions.Count > 0)
         If (result = True) Then
-            exist = (SolutionClient.Items(Location) IsNot Nothing)
+            exist = (SolutionClient.Solutions(Location) IsNot Nothing)
             If (exist = True) Then
                 message = ""
                 message = "Cannot add solution" & Chr(13)
@@ -122,7 +122,7 @@ Partial Public Class SolutionSource
 
         selectedSolution = CType(sender.Tag, Solution)
         errorInfo = Nothing
-        message = "Solution '" & selectedSolution.SolutionName & "'"
+        message = "Solution '" & selectedSolution.DisplayName & "'"
         message = message & " will be removed permanently from the solution explorer." & Chr(13) & Chr(10)
         message = message & "Do you want to remove the selected solution ?"
 
