@@ -31,16 +31,16 @@ Partial Class PowerMDXDesigner
         Me.C1DockingTabPage1 = New C1.Win.C1Command.C1DockingTabPage()
         Me.SPVData = New Cydalio.Win.Controls.SmartPanelViewer()
         Me.SPRowData = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderRow = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderRow = New Cydalio.Win.Controls.CPHeader()
         Me.SPColumnData = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderColumn = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderColumn = New Cydalio.Win.Controls.CPHeader()
         Me.SPFilterData = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderFilter = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderFilter = New Cydalio.Win.Controls.CPHeader()
         Me.SPVFunctions = New Cydalio.Win.Controls.SmartPanelViewer()
         Me.SPRowFunctions = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderRowFunctions = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderRowFunctions = New Cydalio.Win.Controls.CPHeader()
         Me.SPColumnFunctions = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderColumnFunctions = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderColumnFunctions = New Cydalio.Win.Controls.CPHeader()
         Me.RGClear = New C1.Win.C1Ribbon.RibbonGroup()
         Me.MenuClear = New C1.Win.C1Ribbon.RibbonMenu()
         Me.MenuClearAll = New C1.Win.C1Ribbon.RibbonButton()
@@ -61,14 +61,14 @@ Partial Class PowerMDXDesigner
         Me.RibbonSeparator2 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.MenuExecute = New C1.Win.C1Ribbon.RibbonButton()
         Me.SPTable = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeader1 = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeader1 = New Cydalio.Win.Controls.CPHeader()
         Me.CommandDockRight = New C1.Win.C1Command.C1CommandDock()
         Me.SBPanelStatus = New C1.Win.C1Ribbon.RibbonLabel()
         Me.RibbonSeparator7 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.RibbonSeparator9 = New C1.Win.C1Ribbon.RibbonSeparator()
         Me.SBProgressBar = New C1.Win.C1Ribbon.RibbonProgressBar()
         Me.SPMdxEditor = New Cydalio.Win.Controls.SmartPanel()
-        Me.CPHeaderMdxCommand = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.CPHeaderMdxCommand = New Cydalio.Win.Controls.CPHeader()
         Me.MdxEditor = New System.Windows.Forms.RichTextBox()
         Me.RGMeasureGroup = New C1.Win.C1Ribbon.RibbonGroup()
         Me.RCBMeasureGroup = New C1.Win.C1Ribbon.RibbonComboBox()
@@ -91,7 +91,7 @@ Partial Class PowerMDXDesigner
         Me.PageMeasures = New Cydalio.Win.Controls.CPTabPage()
         Me.PageSets = New Cydalio.Win.Controls.CPTabPage()
         Me.SPSubcube = New Cydalio.Win.Controls.SmartPanel()
-        Me.HeaderSubcube = New Cydalio.Win.Controls.CPHeader(Me.components)
+        Me.HeaderSubcube = New Cydalio.Win.Controls.CPHeader()
         Me.MenuClearSubcube = New C1.Win.C1Ribbon.RibbonButton()
         Me.RibbonSeparator11 = New C1.Win.C1Ribbon.RibbonSeparator()
         CType(Me.C1Ribbon1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -311,7 +311,7 @@ Partial Class PowerMDXDesigner
         '
         'SPRowData
         '
-        Me.SPRowData.Headers.Add(Me.CPHeaderRow)
+        Me.SPRowData.CPHeaders.Add(Me.CPHeaderRow)
         Me.SPRowData.SmartPanelViewer = Me.SPVData
         Me.SPRowData.Name = "SPRowData"
         '
@@ -321,7 +321,7 @@ Partial Class PowerMDXDesigner
         '
         'SPColumnData
         '
-        Me.SPColumnData.Headers.Add(Me.CPHeaderColumn)
+        Me.SPColumnData.CPHeaders.Add(Me.CPHeaderColumn)
         Me.SPColumnData.SmartPanelViewer = Me.SPVData
         Me.SPColumnData.Name = "SPColumnData"
         '
@@ -331,7 +331,7 @@ Partial Class PowerMDXDesigner
         '
         'SPFilterData
         '
-        Me.SPFilterData.Headers.Add(Me.CPHeaderFilter)
+        Me.SPFilterData.CPHeaders.Add(Me.CPHeaderFilter)
         Me.SPFilterData.SmartPanelViewer = Me.SPVData
         Me.SPFilterData.Name = "SPFilterData"
         '
@@ -348,7 +348,7 @@ Partial Class PowerMDXDesigner
         '
         'SPRowFunctions
         '
-        Me.SPRowFunctions.Headers.Add(Me.CPHeaderRowFunctions)
+        Me.SPRowFunctions.CPHeaders.Add(Me.CPHeaderRowFunctions)
         Me.SPRowFunctions.SmartPanelViewer = Me.SPVFunctions
         Me.SPRowFunctions.Name = "SPRowFunctions"
         '
@@ -358,7 +358,7 @@ Partial Class PowerMDXDesigner
         '
         'SPColumnFunctions
         '
-        Me.SPColumnFunctions.Headers.Add(Me.CPHeaderColumnFunctions)
+        Me.SPColumnFunctions.CPHeaders.Add(Me.CPHeaderColumnFunctions)
         Me.SPColumnFunctions.SmartPanelViewer = Me.SPVFunctions
         Me.SPColumnFunctions.Name = "SPColumnFunctions"
         '
@@ -474,7 +474,7 @@ Partial Class PowerMDXDesigner
         '
         'SPTable
         '
-        Me.SPTable.Headers.Add(Me.CPHeader1)
+        Me.SPTable.CPHeaders.Add(Me.CPHeader1)
         Me.SPTable.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPTable.Name = "SPTable"
         '
@@ -509,7 +509,7 @@ Partial Class PowerMDXDesigner
         '
         'SPMdxEditor
         '
-        Me.SPMdxEditor.Headers.Add(Me.CPHeaderMdxCommand)
+        Me.SPMdxEditor.CPHeaders.Add(Me.CPHeaderMdxCommand)
         Me.SPMdxEditor.Controls.Add(Me.MdxEditor)
         Me.SPMdxEditor.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPMdxEditor.Name = "SPMdxEditor"
@@ -615,31 +615,31 @@ Partial Class PowerMDXDesigner
         '
         'TabCubeObjects
         '
-        Me.TabCubeObjects.TabPages.Add(Me.PageDimensions)
-        Me.TabCubeObjects.TabPages.Add(Me.PageMeasures)
-        Me.TabCubeObjects.TabPages.Add(Me.PageSets)
+        Me.TabCubeObjects.Controls.Add(Me.PageDimensions)
+        Me.TabCubeObjects.Controls.Add(Me.PageMeasures)
+        Me.TabCubeObjects.Controls.Add(Me.PageSets)
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TabCubeObjects.SelectedPageIndex = 0
         Me.TabCubeObjects.Name = "TabCubeObjects"
         '
         'PageDimensions
         '
-        Me.PageDimensions.Caption = "Dimensions"
+        Me.PageDimensions.Text = "Dimensions"
         Me.PageDimensions.Name = "PageDimensions"
         '
         'PageMeasures
         '
-        Me.PageMeasures.Caption = "Measures"
+        Me.PageMeasures.Text = "Measures"
         Me.PageMeasures.Name = "PageMeasures"
         '
         'PageSets
         '
-        Me.PageSets.Caption = "Sets"
+        Me.PageSets.Text = "Sets"
         Me.PageSets.Name = "PageSets"
         '
         'SPSubcube
         '
-        Me.SPSubcube.Headers.Add(Me.HeaderSubcube)
+        Me.SPSubcube.CPHeaders.Add(Me.HeaderSubcube)
         Me.SPSubcube.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPSubcube.Name = "SPSubcube"
         '
