@@ -239,4 +239,56 @@ Partial Public Class AdomdPivotTable
         End Using
     End Sub
 
+#Region " Distribution analysis "
+
+    ''' <summary>The table's operations: a distribution analysis is run over the grid; the rest go to the base table.</summary>
+    Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
+        Select Case MyOperation
+            Case PivotTableOperations.Distribution_Run
+                Me.RunDistributionAnalysis(MyObject)
+            Case Else
+                MyBase.DoThisOperation(MyOperation, MyObject)
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Runs a distribution analysis over the grid's values: each data cell of the analysis's
+    ''' measure joins the first range whose Low to High holds its value and takes that range's
+    ''' back colour, through a cell style made for the range.
+    ''' </summary>
+    Private Sub RunDistributionAnalysis(ByVal MyObject As Object)
+        Dim MyAnalysis As Cydalio.Olap.Data.DistributionAnalysis = TryCast(MyObject, Cydalio.Olap.Data.DistributionAnalysis)
+        If MyAnalysis Is Nothing OrElse MyAnalysis.Ranges.Count = 0 OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
+        Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Running, MyObject)
+        For MyIndex As Integer = 0 To MyAnalysis.Ranges.Count - 1
+            Dim MyRange As Cydalio.Olap.Data.IDistributionRange = MyAnalysis.Ranges(MyIndex)
+            Dim MyStyleName As String = "DA_" & MyAnalysis.UniqueName & "_" & MyIndex.ToString()
+            If Me.Styles(MyStyleName) IsNot Nothing Then Me.Styles.Remove(MyStyleName)
+            Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = Me.Styles.Add(MyStyleName)
+            MyStyle.BackColor = MyRange.BackColor
+            MyRange.Style = MyStyle
+            MyRange.Cells.Clear()
+            MyRange.IsFound = False
+        Next
+        For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
+            For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+                If Not Me.IsCellOfMeasure(MyRow - mvarStartRow, MyColumn - mvarStartColumn, MyAnalysis.PivotMeasure) Then Continue For
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn - mvarStartColumn, MyRow - mvarStartRow), mvarCellSet.Cells(MyColumn - mvarStartColumn))
+                If MyCell.Value Is Nothing OrElse Not IsNumeric(MyCell.Value) Then Continue For
+                Dim MyValue As Double = CDbl(MyCell.Value)
+                For Each MyRange As Cydalio.Olap.Data.IDistributionRange In MyAnalysis.Ranges
+                    If MyValue >= CDbl(MyRange.Low) AndAlso MyValue <= CDbl(MyRange.High) Then
+                        MyRange.AddRangeCell(MyRow, MyColumn, MyValue)
+                        MyRange.IsFound = True
+                        Me.SetCellStyle(MyRow, MyColumn, CType(MyRange.Style, C1.Win.C1FlexGrid.CellStyle))
+                        Exit For
+                    End If
+                Next
+            Next
+        Next
+        Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Completed, MyObject)
+    End Sub
+
+#End Region
+
 End Class

@@ -1,0 +1,32 @@
+Imports System.IO
+Imports Cydalio.Solutions
+
+''' <summary>
+''' An AdomdPivotTable over the ADOMD stand-in's sample cube (SampleCube.xml), made and run as the
+''' program does (CreateInstance, ExecuteQuery), waiting until its cell set is laid out.
+''' </summary>
+Friend NotInheritable Class SamplePivotTable
+    Implements IDisposable
+
+    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "SamplePivotTable" & Guid.NewGuid.ToString("N"))
+    Public ReadOnly Table As Cydalio.Win.OLAP.PivotTable
+
+    Public Sub New(ByVal MyMdxCommand As String)
+        Directory.CreateDirectory(mvarDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
+        Dim MySource As New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+        Table = Cydalio.Win.OLAP.AdomdPivotTable.CreateInstance(MySource, New Cydalio.Olap.Data.PivotData(MySource.Cube, MyMdxCommand))
+        Table.ExecuteQuery()
+        Dim MyWatch As Stopwatch = Stopwatch.StartNew()
+        Do While Table.Rows.Count = 0 AndAlso MyWatch.ElapsedMilliseconds < 10000
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Table.Dispose()
+        Directory.Delete(mvarDirectory, True)
+    End Sub
+
+End Class
