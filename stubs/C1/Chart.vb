@@ -637,6 +637,12 @@ Namespace C1.Win.C1Chart
         Public Property Height As Single
         Public Property Depth As Single
         Public Property Softness As Single
+        Public Property Darkness As Integer
+        Public Property CornerRadius As Integer
+        Public Property BorderWidth As Integer
+        Public Property OffsetX As Single
+        Public Property OffsetY As Single
+        Public Property Blur As Single
     End Class
 
     ''' <summary>A set of visual effects (a preset of the chart, a style of its effects list).</summary>
@@ -651,6 +657,8 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Light As VisualEffectPart = New VisualEffectsStyle.LightStyle()
         Public ReadOnly Property Edge As VisualEffectPart = New VisualEffectsStyle.EdgeStyle()
         Public ReadOnly Property Colors As VisualEffectPart = New VisualEffectsStyle.ColorOptions()
+        Public ReadOnly Property Border As New VisualEffectPart()
+        Public ReadOnly Property Glass As New VisualEffectPart()
     End Class
 
     ''' <summary>One style of a chart's visual effects, with its colour, edge, light and shadow parts.</summary>
@@ -701,6 +709,11 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Pie As New PieProperties()
         Public ReadOnly Property Bubble As New BubbleProperties()
         Public ReadOnly Property VisualEffectsData As New VisualEffectsData()
+        ''' <summary>The group's own effect settings: shape, lighting, gradient and shadow of its series.</summary>
+        Public ReadOnly Property Shape As New VisualEffectPart()
+        Public ReadOnly Property Lighting As New VisualEffectPart()
+        Public ReadOnly Property Gradient As New VisualEffectPart()
+        Public ReadOnly Property Shadow As New VisualEffectPart()
 
         ''' <summary>The series and point nearest (x, y) within the plot, with their distance in pixels.</summary>
         Public Function CoordToDataIndex(x As Integer, y As Integer, focus As CoordinateFocusEnum, ByRef seriesIndex As Integer, ByRef pointIndex As Integer, ByRef distance As Integer) As Boolean
