@@ -36,7 +36,7 @@ Partial Public Class DialogSearchMembersComplex
 
         ' The filter option and find flag are set before SearchComplex, so that call runs with
         ' them in place.
-        Me.mvarFilterOption = FilterOptionEnum.None
+        Me.mvarFilterOption = FilterOptionEnum.Undefined
         Me.mvarIsFind = MyFind
         ' mvarFirstPass is True only while this call runs inside the constructor.
         Me.SearchComplex()
@@ -65,7 +65,7 @@ Partial Public Class DialogSearchMembersComplex
         Me.KeyPreview = True
         ApplyColorSchema(myColorSchema)
 
-        Me.mvarFilterOption = FilterOptionEnum.None
+        Me.mvarFilterOption = FilterOptionEnum.Undefined
         Me.mvarIsFind = MyFind
         Me.SearchComplex()
         Me.mvarFirstPass = False
