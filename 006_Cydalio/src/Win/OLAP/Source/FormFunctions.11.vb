@@ -255,13 +255,6 @@ Partial Class FormFunctions
     End Function
 
     ''' <summary>
-    ''' Returns False when focus could not be moved to the component.
-    ''' </summary>
-    Friend Shared Function FocusComponent(a As Object) As Boolean
-        Return CType(a, C1.Win.C1InputPanel.InputComponent).Focus()
-    End Function
-
-    ''' <summary>
     ''' With KeyPreview True, the form's KeyDown (see AddControlKeyDown) sees keys before the
     ''' focused child component does.
     ''' </summary>
@@ -382,10 +375,6 @@ Partial Class FormFunctions
 
     Friend Shared Function GetParameterOperator(a As Object) As Cydalio.Connectors.Olap.CVFunctionOperator
         Return CType(a, Cydalio.OlapParser.ParserFunctionParameter).Operator
-    End Function
-
-    Friend Shared Function GetMeasuresByCaption(a As Object) As Object
-        Return CType(a, FormFunctions).MeasuresByCaption
     End Function
 
     Friend Shared Function GetMeasureCount(a As Object) As Integer

@@ -13,25 +13,6 @@ Namespace Win.OLAP.Source
 #Region " Helper "
 
         ''' <summary>
-        ''' Empty or non-numeric input yields 0.0, so callers always get a number.
-        ''' </summary>
-        Private Function GetFunctionValue() As Double
-            If Me.txtFunctionValue.Value IsNot Nothing AndAlso Me.IsNumericVariant(Me.txtFunctionValue.Value) Then
-                Return CDbl(Me.txtFunctionValue.Value)
-            Else
-                Return 0.0
-            End If
-        End Function
-
-        Private Function GetFunctionValue2() As Double
-            If Me.txtFunctionValue2.Value IsNot Nothing AndAlso Me.IsNumericVariant(Me.txtFunctionValue2.Value) Then
-                Return CDbl(Me.txtFunctionValue2.Value)
-            Else
-                Return 0.0
-            End If
-        End Function
-
-        ''' <summary>
         ''' Only the listed numeric types and strings pass; Byte, Boolean, Date and other types fall
         ''' through the Select and return the default False.
         ''' </summary>
