@@ -23,47 +23,14 @@ Partial Public Class AdomdPivotTable
     End Sub
 
 
-    Public Sub UpdateRelevantPageHierarchies(ByVal Connector As SolutionObject)
-        ' Clearing first keeps repeated calls from piling up duplicate filters.
-        Me.PivotData.WithClause.PivotFilters.Clear()
-        For Each Myfilter As PivotFilter In Me.Filters
-            Dim NewFilter As New PivotFilter(Myfilter.Hierarchy, False)
-            ' The tag is carried over so the copy can still be matched to its source filter.
-            NewFilter.Tag = Myfilter.Tag
-            Me.PivotData.WithClause.PivotFilters.Add(NewFilter)
-        Next
-        If Me.CheckMultiDim Then Exit Sub
-    End Sub
 
 
-    Public Function UpdateWhereCondition(ByVal ParserBuilder As ParserBuilder) As ArrayList
-        Dim myList As New ArrayList
-        If ParserBuilder Is Nothing Then Return myList
-        ' One entry per CRLF-separated line. Blank lines are dropped, so empty filter text
-        ' gives an empty list.
-        myList.AddRange(ParserBuilder.FilterParser.ToString.Split(New String() {vbCrLf}, System.StringSplitOptions.RemoveEmptyEntries))
-
-        Return myList
-    End Function
 
 
     Public Function GetPivotCell(ByVal MyRow As Integer, ByVal MyColumn As Integer) As AdomdPivotCell
         Return AdomdPivotCell.CreateInstance(Me, MyRow, MyColumn)
     End Function
 
-    ''
-    '' Purpose: Prepare the tooltip for the specified cell
-    ''
-    Public Function GetTooltips(ByVal MyCell As AdomdPivotCell) As Object
-        If Not Me.ShowTooltips Then Return Nothing
-        If MyCell Is Nothing Then Return Nothing
-
-        Dim MyFormattedValue As String = "WERT2"
-
-        MyFormattedValue = MyCell.Cell.FormattedValue
-        Return MyFormattedValue
-
-    End Function
 
 
 
