@@ -44,15 +44,15 @@ Partial Public Class FormFunctions
 
         ' The parameter boxes are widened to the full Decimal range before the function is loaded
         ' below, so loaded values, including negative ones, are not limited by the default range.
-        Me.numParam1.Minimum = Decimal.MinValue
-        Me.numParam2.Minimum = Decimal.MinValue
-        Me.numParam1.Maximum = Decimal.MaxValue
-        Me.numParam2.Maximum = Decimal.MaxValue
+        Me.txtValue.Minimum = Decimal.MinValue
+        Me.txtValue2.Minimum = Decimal.MinValue
+        Me.txtValue.Maximum = Decimal.MaxValue
+        Me.txtValue2.Maximum = Decimal.MaxValue
 
         ' Spaces are stripped from the name, so "Extra Costs" becomes "ExtraCosts". mvarFirstPass
         ' stays True while the controls are filled from the function and is cleared at the end.
         Me.InitialiseControls(MyFunction, Replace(MyFunctionName, " ", ""))
-        Me.txtFunction.Focus()
+        Me.txtName.Focus()
         ' Key presses reach the form before the focused control, so OnFormKeyDown sees them.
         Me.KeyPreview = True
         Me.ColorSchema = myColorSchema
@@ -85,13 +85,13 @@ Partial Public Class FormFunctions
         mvarFirstPass = True
         mvarCube = MyCube
 
-        Me.numParam1.Minimum = Decimal.MinValue
-        Me.numParam2.Minimum = Decimal.MinValue
-        Me.numParam1.Maximum = Decimal.MaxValue
-        Me.numParam2.Maximum = Decimal.MaxValue
+        Me.txtValue.Minimum = Decimal.MinValue
+        Me.txtValue2.Minimum = Decimal.MinValue
+        Me.txtValue.Maximum = Decimal.MaxValue
+        Me.txtValue2.Maximum = Decimal.MaxValue
 
         InitialiseControls(MyParserFunction)
-        Me.txtFunction.Focus()
+        Me.txtName.Focus()
         Me.KeyPreview = True
         Me.ColorSchema = myColorSchema
 

@@ -30,75 +30,75 @@ Namespace Win.OLAP.Source
             vstrCommand = String.Empty
             ParserParameter = Nothing
 
-            cboOperator.Items.Clear()
+            cmbCondition.Items.Clear()
             ' The order of these items must match the indexes that the operator mapping further
             ' down selects.
-            cboOperator.Items.Add(New InputOption("Less than"))
-            cboOperator.Items.Add(New InputOption("Less or Equal to"))
-            cboOperator.Items.Add(New InputOption("Equal to"))
-            cboOperator.Items.Add(New InputOption("Equal or More than"))
-            cboOperator.Items.Add(New InputOption("More than"))
-            cboOperator.Items.Add(New InputOption("Different than"))
-            cboOperator.Items.Add(New InputOption("Between"))
-            cboOperator.Items.Add(New InputOption("Outside"))
-            cboOperator.SelectedIndex = 0
+            cmbCondition.Items.Add(New InputOption("Less than"))
+            cmbCondition.Items.Add(New InputOption("Less or Equal to"))
+            cmbCondition.Items.Add(New InputOption("Equal to"))
+            cmbCondition.Items.Add(New InputOption("Equal or More than"))
+            cmbCondition.Items.Add(New InputOption("More than"))
+            cmbCondition.Items.Add(New InputOption("Different than"))
+            cmbCondition.Items.Add(New InputOption("Between"))
+            cmbCondition.Items.Add(New InputOption("Outside"))
+            cmbCondition.SelectedIndex = 0
 
             PrepareFunctions("")
 
             mvarParserFunction = MyParserFunction
 
-            txtFunction.Text = mvarParserFunction.Caption
+            txtName.Text = mvarParserFunction.Caption
 
             Try
                 ' A caption such as "Top Count - Sales" gives the name "TopCount": the text before
                 ' " -" with all spaces removed. If this fails, the name stays as it was.
                 vstrGridValues = Split(mvarParserFunction.Caption, " -")
-                mvarParserFunction.Name = vstrGridValues(0)
-                mvarParserFunction.Name = Replace(mvarParserFunction.Name, " ", "")
+                mvarParserFunction.FunctionName = vstrGridValues(0)
+                mvarParserFunction.FunctionName = Replace(mvarParserFunction.FunctionName, " ", "")
             Catch ex As Exception
             End Try
 
-            If cboFunction.Items.Count > 0 Then
+            If ComboBoxFunction.Items.Count > 0 Then
                 ' Matching is case-sensitive, and an unknown name selects index 0. These indexes
-                ' must follow the item order of cboFunction.
-                Select Case mvarParserFunction.Name
+                ' must follow the item order of ComboBoxFunction.
+                Select Case mvarParserFunction.FunctionName
                     Case "TopCount"
-                        cboFunction.SelectedIndex = 0
+                        ComboBoxFunction.SelectedIndex = 0
                     Case "TopPercent"
-                        cboFunction.SelectedIndex = 1
+                        ComboBoxFunction.SelectedIndex = 1
                     Case "TopSum"
-                        cboFunction.SelectedIndex = 2
+                        ComboBoxFunction.SelectedIndex = 2
                     Case "BottomCount"
-                        cboFunction.SelectedIndex = 3
+                        ComboBoxFunction.SelectedIndex = 3
                     Case "BottomPercent"
-                        cboFunction.SelectedIndex = 4
+                        ComboBoxFunction.SelectedIndex = 4
                     Case "BottomSum"
-                        cboFunction.SelectedIndex = 5
+                        ComboBoxFunction.SelectedIndex = 5
                     Case "Head"
-                        cboFunction.SelectedIndex = 6
+                        ComboBoxFunction.SelectedIndex = 6
                     Case "Tail"
-                        cboFunction.SelectedIndex = 7
+                        ComboBoxFunction.SelectedIndex = 7
                     Case "Order"
-                        cboFunction.SelectedIndex = 8
+                        ComboBoxFunction.SelectedIndex = 8
                     Case "Filter"
-                        cboFunction.SelectedIndex = 9
+                        ComboBoxFunction.SelectedIndex = 9
                     Case "NonEmpty"
-                        cboFunction.SelectedIndex = 10
+                        ComboBoxFunction.SelectedIndex = 10
                     Case "Hierarchize"
-                        cboFunction.SelectedIndex = 11
+                        ComboBoxFunction.SelectedIndex = 11
                     Case "OrderByABC"
-                        cboFunction.SelectedIndex = 12
+                        ComboBoxFunction.SelectedIndex = 12
                     Case "Remove"
-                        cboFunction.SelectedIndex = 13
+                        ComboBoxFunction.SelectedIndex = 13
                     Case Else
-                        cboFunction.SelectedIndex = 0
+                        ComboBoxFunction.SelectedIndex = 0
                 End Select
             End If
 
             RefreshFunctionControls()
 
-            If mvarParserFunction.Parameters.Count > 0 Then
-                ParserParameter = mvarParserFunction.Parameters(0)
+            If mvarParserFunction.FunctionParameters.Count > 0 Then
+                ParserParameter = mvarParserFunction.FunctionParameters(0)
             End If
 
             If ParserParameter IsNot Nothing AndAlso Not String.IsNullOrEmpty(ParserParameter.Value) Then
@@ -107,8 +107,8 @@ Namespace Win.OLAP.Source
 
             vblnBetween = False
 
-            If cboFunction.Items.Count > 0 Then
-                Select Case mvarParserFunction.Name
+            If ComboBoxFunction.Items.Count > 0 Then
+                Select Case mvarParserFunction.FunctionName
                     Case "TopCount", "TopPercent", "TopSum", "BottomCount", "BottomPercent", "BottomSum", "Head", "Tail"
                         If ParserParameter IsNot Nothing Then
                             numValue.Value = CDec(ParserParameter.Number)
@@ -122,8 +122,8 @@ Namespace Win.OLAP.Source
                             ' The sort order is read only when there are exactly two parameters,
                             ' and from the second one. ParserParameter now points at it, so the
                             ' expression read below comes from it too.
-                            If mvarParserFunction.Parameters.Count = 2 Then
-                                ParserParameter = mvarParserFunction.Parameters(1)
+                            If mvarParserFunction.FunctionParameters.Count = 2 Then
+                                ParserParameter = mvarParserFunction.FunctionParameters(1)
                             Else
                                 ParserParameter = Nothing
                             End If
@@ -157,26 +157,26 @@ Namespace Win.OLAP.Source
                             If Not (ParserParameter.Operator = CVFunctionOperator.None) Then
                                 Select Case ParserParameter.Operator
                                     Case CVFunctionOperator.LessThan
-                                        cboOperator.SelectedIndex = 0
+                                        cmbCondition.SelectedIndex = 0
                                     Case CVFunctionOperator.LessOrEqual
-                                        cboOperator.SelectedIndex = 1
+                                        cmbCondition.SelectedIndex = 1
                                     Case CVFunctionOperator.Equal
-                                        cboOperator.SelectedIndex = 2
+                                        cmbCondition.SelectedIndex = 2
                                     Case CVFunctionOperator.EqualOrMore
-                                        cboOperator.SelectedIndex = 3
+                                        cmbCondition.SelectedIndex = 3
                                     Case CVFunctionOperator.MoreThan
-                                        cboOperator.SelectedIndex = 4
+                                        cmbCondition.SelectedIndex = 4
                                     Case CVFunctionOperator.Different
-                                        cboOperator.SelectedIndex = 5
+                                        cmbCondition.SelectedIndex = 5
                                     Case CVFunctionOperator.Between
-                                        cboOperator.SelectedIndex = 6
+                                        cmbCondition.SelectedIndex = 6
                                         vblnBetween = True
                                 End Select
                             End If
                         End If
 
                     Case Else
-                        cboFunction.SelectedIndex = 0
+                        ComboBoxFunction.SelectedIndex = 0
                 End Select
             End If
 
@@ -207,11 +207,11 @@ Namespace Win.OLAP.Source
             End Try
 
             For i = 0 To mvarQueryMeasures.Count - 1
-                ' The comparison ignores case and the first match wins. With no match, txtMeasure
+                ' The comparison ignores case and the first match wins. With no match, TextBoxMeasure
                 ' is left unchanged.
                 If String.Equals(UCase(vstrCommand), UCase(mvarQueryMeasures(i).UniqueName)) Then
-                    txtMeasure.Text = mvarQueryMeasures(i).Caption
-                    txtMeasure.Tag = mvarQueryMeasures(i)
+                    TextBoxMeasure.Text = mvarQueryMeasures(i).Caption
+                    TextBoxMeasure.Tag = mvarQueryMeasures(i)
                     Exit For
                 End If
             Next

@@ -22,8 +22,8 @@ Namespace Win.OLAP.Source
             Call PrepareFunctions(MyFunction)
 
             ' The first function is the default until a parsed name overrides it.
-            If cboFunction.Items.Count > 0 Then
-                cboFunction.SelectedIndex = 0
+            If ComboBoxFunction.Items.Count > 0 Then
+                ComboBoxFunction.SelectedIndex = 0
             End If
 
             Try
@@ -36,96 +36,96 @@ Namespace Win.OLAP.Source
             Catch ex As Exception
             End Try
 
-            ' Each name maps to a fixed index, so this relies on cboFunction listing the functions
+            ' Each name maps to a fixed index, so this relies on ComboBoxFunction listing the functions
             ' in exactly this order. Unknown names fall back to index 0.
             If MyFunction <> "" Then
                 Select Case UCase(MyFunction)
                     Case UCase("TopCount")
-                        cboFunction.SelectedIndex = 0
+                        ComboBoxFunction.SelectedIndex = 0
 
                     Case UCase("TopPercent")
-                        cboFunction.SelectedIndex = 1
+                        ComboBoxFunction.SelectedIndex = 1
 
                     Case UCase("TopSum")
-                        cboFunction.SelectedIndex = 2
+                        ComboBoxFunction.SelectedIndex = 2
 
                     Case UCase("BottomCount")
-                        cboFunction.SelectedIndex = 3
+                        ComboBoxFunction.SelectedIndex = 3
 
                     Case UCase("BottomPercent")
-                        cboFunction.SelectedIndex = 4
+                        ComboBoxFunction.SelectedIndex = 4
 
                     Case UCase("BottomSum")
-                        cboFunction.SelectedIndex = 5
+                        ComboBoxFunction.SelectedIndex = 5
 
                     Case UCase("Head")
-                        cboFunction.SelectedIndex = 6
+                        ComboBoxFunction.SelectedIndex = 6
 
                     Case UCase("Tail")
-                        cboFunction.SelectedIndex = 7
+                        ComboBoxFunction.SelectedIndex = 7
 
                     Case UCase("Order")
-                        cboFunction.SelectedIndex = 8
+                        ComboBoxFunction.SelectedIndex = 8
 
                     Case UCase("Filter")
-                        cboFunction.SelectedIndex = 9
+                        ComboBoxFunction.SelectedIndex = 9
 
                     Case UCase("NonEmpty")
-                        cboFunction.SelectedIndex = 10
+                        ComboBoxFunction.SelectedIndex = 10
 
                     Case UCase("Hierarchize")
-                        cboFunction.SelectedIndex = 11
+                        ComboBoxFunction.SelectedIndex = 11
 
                     Case UCase("OrderByABC")
-                        cboFunction.SelectedIndex = 12
+                        ComboBoxFunction.SelectedIndex = 12
 
                     Case UCase("Remove")
-                        cboFunction.SelectedIndex = 13
+                        ComboBoxFunction.SelectedIndex = 13
 
                     Case Else
-                        cboFunction.SelectedIndex = 0
+                        ComboBoxFunction.SelectedIndex = 0
                 End Select
 
                 ' This shows the space-stripped name, not the text that was passed in.
-                txtFunctionName.Text = MyFunction
+                txtName.Text = MyFunction
             Else
-                txtFunctionName.Text = "TopCount"
+                txtName.Text = "TopCount"
             End If
 
             ' A supplied name replaces the parsed one and locks the box against editing.
             If MyFunctionName <> "" Then
-                txtFunctionName.Text = MyFunctionName
-                txtFunctionName.ReadOnly = True
+                txtName.Text = MyFunctionName
+                txtName.ReadOnly = True
             End If
 
             Try
                 ' The six blank entries keep "NOT" at index 6, which is the index selected below
                 ' for Remove.
-                If cboFunction.SelectedIndex = 13 Then
-                    cboOperator.Items.Clear()
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption(""))
-                    cboOperator.Items.Add(New InputOption("NOT"))
+                If ComboBoxFunction.SelectedIndex = 13 Then
+                    cmbCondition.Items.Clear()
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption(""))
+                    cmbCondition.Items.Add(New InputOption("NOT"))
                 Else
-                    cboOperator.Items.Clear()
-                    cboOperator.Items.Add(New InputOption("Less than"))
-                    cboOperator.Items.Add(New InputOption("Less or Equal to"))
-                    cboOperator.Items.Add(New InputOption("Equal to"))
-                    cboOperator.Items.Add(New InputOption("Equal or More than"))
-                    cboOperator.Items.Add(New InputOption("More than"))
-                    cboOperator.Items.Add(New InputOption("Different than"))
-                    cboOperator.Items.Add(New InputOption("Between"))
-                    cboOperator.Items.Add(New InputOption("Outside"))
+                    cmbCondition.Items.Clear()
+                    cmbCondition.Items.Add(New InputOption("Less than"))
+                    cmbCondition.Items.Add(New InputOption("Less or Equal to"))
+                    cmbCondition.Items.Add(New InputOption("Equal to"))
+                    cmbCondition.Items.Add(New InputOption("Equal or More than"))
+                    cmbCondition.Items.Add(New InputOption("More than"))
+                    cmbCondition.Items.Add(New InputOption("Different than"))
+                    cmbCondition.Items.Add(New InputOption("Between"))
+                    cmbCondition.Items.Add(New InputOption("Outside"))
                 End If
 
-                If cboFunction.SelectedIndex = 13 Then
-                    cboOperator.SelectedIndex = 6
+                If ComboBoxFunction.SelectedIndex = 13 Then
+                    cmbCondition.SelectedIndex = 6
                 Else
-                    cboOperator.SelectedIndex = 0
+                    cmbCondition.SelectedIndex = 0
                 End If
             Catch ex As Exception
             End Try
@@ -141,9 +141,9 @@ Namespace Win.OLAP.Source
 
             ' A measure already in the box is kept. Otherwise the first measure becomes the
             ' default, and its object is stored in Tag.
-            If txtMeasure.Text = "" Then
-                txtMeasure.Text = mvarQueryMeasures(0).Name
-                txtMeasure.Tag = mvarQueryMeasures(0)
+            If TextBoxMeasure.Text = "" Then
+                TextBoxMeasure.Text = mvarQueryMeasures(0).Name
+                TextBoxMeasure.Tag = mvarQueryMeasures(0)
             End If
 
             Call BuildFunction()

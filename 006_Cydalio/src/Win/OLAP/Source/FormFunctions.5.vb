@@ -9,21 +9,21 @@ Partial Public Class FormFunctions
     Implements Common.IColorSchema
 
     ''' <summary>
-    ''' Applies the function picked in FunctionComboBox. It sets the function type, MDX name and
+    ''' Applies the function picked in ComboBoxFunction. It sets the function type, MDX name and
     ''' caption on mvarParserFunction, shows only the inputs that function uses, resets their
     ''' defaults and operator list, and then rebuilds the expression.
     ''' </summary>
     Private Sub SelectedFunction()
         ' SelectedIndex is -1 when nothing is selected. In that case the controls and
         ' mvarParserFunction keep their current state and no expression is rebuilt.
-        If FunctionComboBox.SelectedIndex < 0 Then
+        If ComboBoxFunction.SelectedIndex < 0 Then
             Exit Sub
         End If
 
         ' The combo index is compared directly with PredefinedMdxFunctions values. The item order
-        ' in FunctionComboBox must therefore match the numbering of that enumeration, or the wrong
+        ' in ComboBoxFunction must therefore match the numbering of that enumeration, or the wrong
         ' function is applied.
-        Select Case FunctionComboBox.SelectedIndex
+        Select Case ComboBoxFunction.SelectedIndex
             Case PredefinedMdxFunctions.BottomCount
                 mvarParserFunction.FunctionType = PredefinedMdxFunctions.BottomCount
                 mvarParserFunction.MdxFunction = "BottomCount"
@@ -31,7 +31,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -47,7 +47,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Hidden
                 ArgumentComboBox.Visibility = Visibility.Hidden
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -61,7 +61,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -75,7 +75,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Visible
                 SortAscendingOption.Visibility = Visibility.Visible
                 SortHeader.Visibility = Visibility.Visible
@@ -89,7 +89,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Hidden
                 ArgumentComboBox.Visibility = Visibility.Hidden
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -103,7 +103,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -119,7 +119,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -133,7 +133,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Hidden
                 ArgumentComboBox.Visibility = Visibility.Hidden
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -149,7 +149,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -163,7 +163,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -180,7 +180,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Hidden
                 ArgumentComboBox.Visibility = Visibility.Hidden
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Visible
                 SortAscendingOption.Visibility = Visibility.Visible
                 SortHeader.Visibility = Visibility.Visible
@@ -194,7 +194,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Collapsed
+                cmbCondition.Visibility = Visibility.Collapsed
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -208,7 +208,7 @@ Partial Public Class FormFunctions
 
                 ArgumentHeader.Visibility = Visibility.Visible
                 ArgumentComboBox.Visibility = Visibility.Visible
-                OperatorComboBox.Visibility = Visibility.Visible
+                cmbCondition.Visibility = Visibility.Visible
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -226,7 +226,7 @@ Partial Public Class FormFunctions
                 ' The argument header stays visible for Remove while its combo box is hidden, and
                 ' only the operator choice is offered.
                 ArgumentComboBox.Visibility = Visibility.Hidden
-                OperatorComboBox.Visibility = Visibility.Visible
+                cmbCondition.Visibility = Visibility.Visible
                 SortDescendingOption.Visibility = Visibility.Hidden
                 SortAscendingOption.Visibility = Visibility.Hidden
                 SortHeader.Visibility = Visibility.Hidden
@@ -237,50 +237,50 @@ Partial Public Class FormFunctions
 
         ' Remove gets its own operator list of seven entries, of which only the last carries a
         ' label. Its position, index 6, is the one preselected below.
-        If FunctionComboBox.SelectedIndex = PredefinedMdxFunctions.Remove Then
+        If ComboBoxFunction.SelectedIndex = PredefinedMdxFunctions.Remove Then
             mvarParserFunction.FunctionType = PredefinedMdxFunctions.Remove
-            OperatorComboBox.Items.Clear()
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("NOT"))
+            cmbCondition.Items.Clear()
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption(""))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("NOT"))
         Else
             ' The order of this list is relied on later. Indexes 6 and 7, Between and Outside, are
             ' the operators that need a second value.
-            OperatorComboBox.Items.Clear()
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Less than"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Less or Equal to"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Equal to"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Equal or More than"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("More than"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Different than"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Between"))
-            OperatorComboBox.Items.Add(New C1.Win.C1InputPanel.InputOption("Outside"))
+            cmbCondition.Items.Clear()
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Less than"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Less or Equal to"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Equal to"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Equal or More than"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("More than"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Different than"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Between"))
+            cmbCondition.Items.Add(New C1.Win.C1InputPanel.InputOption("Outside"))
         End If
 
         ' This must come after the list is repopulated, because Items.Clear() drops the previous
         ' selection. Remove preselects its seventh entry, NOT, and every other function starts at
         ' Less than.
-        If FunctionComboBox.SelectedIndex = PredefinedMdxFunctions.Remove Then
-            OperatorComboBox.SelectedIndex = 6
+        If ComboBoxFunction.SelectedIndex = PredefinedMdxFunctions.Remove Then
+            cmbCondition.SelectedIndex = 6
         Else
-            OperatorComboBox.SelectedIndex = 0
+            cmbCondition.SelectedIndex = 0
         End If
 
         ' Disabled by default. Hierarchize, OrderByABC and Remove have no branch in the next
         ' Select, so the parameters group stays disabled for them.
-        ParametersGroup.Enabled = False
+        GBValues.Enabled = False
 
-        Select Case FunctionComboBox.SelectedIndex
+        Select Case ComboBoxFunction.SelectedIndex
             ' The ranking functions show ExpressionOption and MemberOption disabled and hide
             ' LevelOption, while the parameters group is enabled.
             Case PredefinedMdxFunctions.TopCount, PredefinedMdxFunctions.TopPercent, PredefinedMdxFunctions.TopSum, PredefinedMdxFunctions.BottomCount, PredefinedMdxFunctions.BottomPercent, PredefinedMdxFunctions.BottomSum
                 ExpressionOption.Enabled = False
                 ExpressionOption.Visibility = Visibility.Visible
-                ParametersGroup.Enabled = True
+                GBValues.Enabled = True
                 LevelOption.Enabled = True
                 LevelOption.Visibility = Visibility.Hidden
                 MemberOption.Enabled = False
@@ -291,7 +291,7 @@ Partial Public Class FormFunctions
             Case PredefinedMdxFunctions.Head, PredefinedMdxFunctions.Tail
                 ExpressionOption.Enabled = True
                 ExpressionOption.Visibility = Visibility.Hidden
-                ParametersGroup.Enabled = False
+                GBValues.Enabled = False
                 LevelOption.Enabled = True
                 LevelOption.Visibility = Visibility.Hidden
                 MemberOption.Enabled = False
@@ -301,7 +301,7 @@ Partial Public Class FormFunctions
             Case PredefinedMdxFunctions.Order
                 ExpressionOption.Enabled = False
                 ExpressionOption.Visibility = Visibility.Visible
-                ParametersGroup.Enabled = True
+                GBValues.Enabled = True
                 LevelOption.Enabled = False
                 LevelOption.Visibility = Visibility.Visible
                 MemberOption.Enabled = False
@@ -310,7 +310,7 @@ Partial Public Class FormFunctions
             Case PredefinedMdxFunctions.Filter
                 ExpressionOption.Enabled = False
                 ExpressionOption.Visibility = Visibility.Visible
-                ParametersGroup.Enabled = True
+                GBValues.Enabled = True
                 LevelOption.Enabled = False
                 LevelOption.Visibility = Visibility.Visible
                 MemberOption.Enabled = False
@@ -319,8 +319,8 @@ Partial Public Class FormFunctions
                 ' This reads the operator index set just above. On every switch to Filter that
                 ' index is 0, so the second value box starts hidden. It is shown only for index 6
                 ' or higher, the two-value operators Between and Outside.
-                If OperatorComboBox.SelectedIndex >= 0 Then
-                    If OperatorComboBox.SelectedIndex >= 6 Then
+                If cmbCondition.SelectedIndex >= 0 Then
+                    If cmbCondition.SelectedIndex >= 6 Then
                         SecondValueNumericBox.Visibility = Visibility.Visible
                     Else
                         SecondValueNumericBox.Visibility = Visibility.Hidden
@@ -332,7 +332,7 @@ Partial Public Class FormFunctions
             Case PredefinedMdxFunctions.NonEmpty
                 ExpressionOption.Enabled = False
                 ExpressionOption.Visibility = Visibility.Visible
-                ParametersGroup.Enabled = True
+                GBValues.Enabled = True
                 LevelOption.Enabled = True
                 LevelOption.Visibility = Visibility.Hidden
                 MemberOption.Enabled = False

@@ -23,7 +23,7 @@ Partial Public Class FormFunctions
 
         Dim mvarText As String
 
-        mvarText = GetExpression()
+        mvarText = CStr(GetExpression(Me))
 
         ' Only condition index 6 requires members; other conditions save even with an empty
         ' expression.

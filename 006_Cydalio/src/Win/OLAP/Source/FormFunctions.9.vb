@@ -14,14 +14,14 @@ Partial Public Class FormFunctions
         Get
             ' Exact type matches only. Any other tag, or none, falls back to a measure reference
             ' built from the node text.
-            If SelectedTuple.Tag IsNot Nothing AndAlso SelectedTuple.Tag.GetType Is GetType(Measure) Then
-                Return CType(SelectedTuple.Tag, Measure).Expression
-            ElseIf SelectedTuple.Tag IsNot Nothing AndAlso SelectedTuple.Tag.GetType Is GetType(PivotMeasure) Then
-                Return CType(SelectedTuple.Tag, PivotMeasure).Expression
-            ElseIf SelectedTuple.Tag IsNot Nothing AndAlso SelectedTuple.Tag.GetType Is GetType(CalculatedMember) Then
-                Return CType(SelectedTuple.Tag, CalculatedMember).Expression
+            If TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(Measure) Then
+                Return CType(TextBoxMeasure.Tag, Measure).Expression
+            ElseIf TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(PivotMeasure) Then
+                Return CType(TextBoxMeasure.Tag, PivotMeasure).Expression
+            ElseIf TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(CalculatedMember) Then
+                Return CType(TextBoxMeasure.Tag, CalculatedMember).Expression
             Else
-                Return "[Measures].[" & SelectedTuple.Text & "]"
+                Return "[Measures].[" & TextBoxMeasure.Text & "]"
             End If
         End Get
     End Property
@@ -42,12 +42,12 @@ Partial Public Class FormFunctions
         Dim keyCode As Keys = e.KeyCode
         If keyCode = Keys.Enter Then
             ' Enter confirms only while Accept is enabled, i.e. once a name is set.
-            If RibbonButtonAccept.Enabled Then
+            If ButtonOK.Enabled Then
                 ' The handlers get Nothing as sender, so they must not depend on it.
-                RibbonButtonAccept_Click(Nothing, EventArgs.Empty)
+                OnButtonOkClick(Nothing, EventArgs.Empty)
             End If
         ElseIf keyCode = Keys.Escape Then
-            RibbonButtonCancel_Click(Nothing, EventArgs.Empty)
+            OnButtonCancelClick(Nothing, EventArgs.Empty)
         End If
     End Sub
 
