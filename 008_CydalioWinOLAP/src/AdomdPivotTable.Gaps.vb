@@ -118,19 +118,27 @@ Partial Public Class AdomdPivotTable
 #End Region
 
     ''' <summary>
-    ''' Fills the measure's data with its values in the cell set (every cell when no axis holds a
-    ''' measure member, else the cells whose tuple holds this measure) and computes its statistics.
+    ''' Fills the measure's data with its values in the cell set, one row and column for each row and
+    ''' column holding the measure (every cell when no axis holds a measure member), and computes its
+    ''' statistics.
     ''' </summary>
     Public Overrides Sub PrepareDescriptiveStatistics(ByRef MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure)
         If MyPivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
         Dim MyColumnCount As Integer = mvarCellSet.Axes(0).Positions.Count
         Dim MyRowCount As Integer = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Axes(1).Positions.Count, 1)
-        MyPivotMeasure.PrepareData(MyRowCount, MyColumnCount)
+        Dim MyRows As New List(Of Integer), MyColumns As New List(Of Integer)
         For MyRow As Integer = 0 To MyRowCount - 1
             For MyColumn As Integer = 0 To MyColumnCount - 1
                 If Not Me.IsCellOfMeasure(MyRow, MyColumn, MyPivotMeasure) Then Continue For
+                If Not MyRows.Contains(MyRow) Then MyRows.Add(MyRow)
+                If Not MyColumns.Contains(MyColumn) Then MyColumns.Add(MyColumn)
+            Next
+        Next
+        MyPivotMeasure.PrepareData(MyRows.Count, MyColumns.Count)
+        For Each MyRow As Integer In MyRows
+            For Each MyColumn As Integer In MyColumns
                 Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn, MyRow), mvarCellSet.Cells(MyColumn))
-                If MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value) Then MyPivotMeasure.Data.SetValue(CDbl(MyCell.Value), MyRow + 1, MyColumn + 1)
+                If MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value) Then MyPivotMeasure.Data.SetValue(CDbl(MyCell.Value), MyRows.IndexOf(MyRow) + 1, MyColumns.IndexOf(MyColumn) + 1)
             Next
         Next
         MyPivotMeasure.PrepareDescriptiveStatistics()
