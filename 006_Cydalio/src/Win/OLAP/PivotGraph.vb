@@ -80,7 +80,7 @@ Partial Public MustInherit Class PivotGraph
     ''' <summary>
     ''' The graph itself: it is the chart its callers draw on.
     ''' </summary>
-    Public ReadOnly Property Chart() As C1.Win.C1Chart.C1Chart
+    Public ReadOnly Property Chart() As PivotGraph
         Get
             Return Me
         End Get
