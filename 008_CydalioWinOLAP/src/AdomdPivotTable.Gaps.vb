@@ -247,6 +247,26 @@ Partial Public Class AdomdPivotTable
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The measure of a grid cell: the table's only measure, else the one whose member sits in the
+    ''' cell's row or column tuple; Nothing for a header cell or an unknown measure.
+    ''' </summary>
+    Friend Function GetPivotMeasure(ByVal MyRow As Integer, ByVal MyColumn As Integer) As Cydalio.Olap.Data.PivotMeasure
+        If Me.PivotMeasures Is Nothing OrElse Me.PivotMeasures.Count = 0 Then Return Nothing
+        If Me.PivotMeasures.Count = 1 Then Return Me.PivotMeasures(0)
+        If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 OrElse MyRow < mvarStartRow OrElse MyColumn < mvarStartColumn OrElse MyRow >= Me.Rows.Count OrElse MyColumn >= Me.Cols.Count Then Return Nothing
+        For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In Me.PivotMeasures
+            Dim MyFound As Boolean = False
+            For MyAxis As Integer = 0 To Math.Min(mvarCellSet.Axes.Count, 2) - 1
+                For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In mvarCellSet.Axes(MyAxis).Positions(If(MyAxis = 0, MyColumn - mvarStartColumn, MyRow - mvarStartRow)).Members
+                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) AndAlso (String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name)) Then MyFound = True
+                Next
+            Next
+            If MyFound Then Return MyPivotMeasure
+        Next
+        Return Nothing
+    End Function
+
 #Region " Distribution analysis "
 
     ''' <summary>The table's operations: a distribution analysis is run over the grid; the rest go to the base table.</summary>
