@@ -39,7 +39,7 @@ Partial Public Class DialogParallelPeriod
         Dim F As C1FlexGrid
         Dim bCurrentFocusOnGridFilters As Boolean
 
-        F = HostFlexGrid1
+        F = HostFlexGrid1.C1FlexGrid
 
         ' Row 0 is the header, so a row above 0 means a filter condition is selected.
         bCurrentFocusOnGridFilters = (F.Row > 0)
