@@ -14,11 +14,17 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>Runs the table's own query: the parser builder's MDX, else the pivot data's.</summary>
     Public NotOverridable Overrides Sub ExecuteQuery()
+        Dim MyMdxCommand As String = Me.TableMdxCommand()
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+    ''' <summary>The table's own MDX: its parser builder's, else its pivot data's.</summary>
+    Private Function TableMdxCommand() As String
         Dim MyMdxCommand As String = String.Empty
         If mvarParserBuilder IsNot Nothing Then MyMdxCommand = CStr(mvarParserBuilder)
         If String.IsNullOrEmpty(MyMdxCommand) AndAlso mvarPivotData IsNot Nothing Then MyMdxCommand = mvarPivotData.OrginalMdx
-        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
-    End Sub
+        Return MyMdxCommand
+    End Function
 
     ''' <summary>Takes the builder (and the pivot data of its MDX), then runs it.</summary>
     Public Overrides Sub ExecuteQuery(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder)
@@ -157,11 +163,11 @@ Partial Public Class AdomdPivotTable
         Return Not MyFound
     End Function
 
-    ''' <summary>Writes the table's query into the report file's query: the MDX its parser builder gives.</summary>
+    ''' <summary>Writes the table's query into the report file's query: the MDX it runs.</summary>
     Public Overrides Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
         Dim MyPivotQuery As Cydalio.Solutions.PivotQuery = TryCast(MySource, Cydalio.Solutions.PivotQuery)
         If MyPivotQuery Is Nothing Then Exit Sub
-        If mvarParserBuilder IsNot Nothing Then MyPivotQuery.CurrentMdx = CStr(mvarParserBuilder)
+        MyPivotQuery.CurrentMdx = Me.TableMdxCommand()
     End Sub
 
     ''' <summary>Reads the layout a report file's query holds: its MDX gives the parser builder's cube and the pivot data.</summary>
