@@ -33,4 +33,34 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
+    Private Sub OnExecutionCompletedForRankTrend(ByVal MyCellSet As CellSet, ByVal MyLastError As ErrorInfo.ApplicationError, ByVal MyIsInternalQuery As Boolean, ByVal MyRebuild As Boolean)
+        Dim ColumnHeaderCaption As String
+        Dim MySource As PivotTable = Me
+
+        OnPropertyChanged(MySource, PivotTableEvents.Executed, Nothing)
+        Try
+            ColumnHeaderCaption = String.Empty
+            Dim MyMeasure As String = ""
+            Dim MyAxisOrdinal As Integer = 0
+            Dim MyError As ErrorInfo.ApplicationError = Nothing
+
+            If MyCellSet Is Nothing Then
+                OnPropertyChanged(MySource, PivotTableEvents.ExecutionFailed, IIf(MyLastError Is Nothing, Nothing, MyLastError))
+            End If
+
+            If MyCellSet.Axes Is Nothing Then
+                Exit Sub
+            Else
+                ' Only a two-axis cell set that holds cells replaces the stored one.
+                If MyCellSet.Axes.Count = 2 Then
+                    If MyCellSet.Cells Is Nothing Then Exit Sub
+                    If MyCellSet.Cells.Count = 0 Then Exit Sub
+
+                    mvarCellSet = MyCellSet
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class
