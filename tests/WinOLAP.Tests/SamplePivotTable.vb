@@ -3,7 +3,8 @@ Imports Cydalio.Solutions
 
 ''' <summary>
 ''' An AdomdPivotTable over the ADOMD stand-in's sample cube (SampleCube.xml), made and run as the
-''' program does (CreateInstance, ExecuteQuery), waiting until its cell set is laid out.
+''' program does (CreateInstance, ExecuteQuery, on the form given), waiting until its query ends
+''' and its completion has been handled.
 ''' </summary>
 Friend NotInheritable Class SamplePivotTable
     Implements IDisposable
@@ -11,17 +12,22 @@ Friend NotInheritable Class SamplePivotTable
     Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "SamplePivotTable" & Guid.NewGuid.ToString("N"))
     Public ReadOnly Table As Cydalio.Win.OLAP.PivotTable
 
-    Public Sub New(ByVal MyMdxCommand As String)
+    Public Sub New(ByVal MyMdxCommand As String, Optional ByVal MyForm As Form = Nothing)
         Directory.CreateDirectory(mvarDirectory)
         Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
         Dim MySource As New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
         Table = Cydalio.Win.OLAP.AdomdPivotTable.CreateInstance(MySource, New Cydalio.Olap.Data.PivotData(MySource.Cube, MyMdxCommand))
+        If MyForm IsNot Nothing Then MyForm.Controls.Add(Table)
         Table.ExecuteQuery()
         Dim MyWatch As Stopwatch = Stopwatch.StartNew()
-        Do While Table.Rows.Count = 0 AndAlso MyWatch.ElapsedMilliseconds < 10000
+        Do While Table.IsExecuting AndAlso MyWatch.ElapsedMilliseconds < 10000
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
+        For MyPass As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
