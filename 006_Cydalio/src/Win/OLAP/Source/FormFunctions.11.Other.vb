@@ -18,5 +18,10 @@ Partial Class FormFunctions
         Return CType(a, FormFunctions).MeasuresByCaption
     End Function
 
+' Moved out of FormFunctions.11.vb: CallSelectedFunction, which nothing calls, and whose SelectedFunction moved to FormFunctions.5.Other.vb.
+    Friend Shared Sub CallSelectedFunction(a As Object)
+        CType(a, FormFunctions).SelectedFunction()
+    End Sub
+
 End Class
 End Namespace

@@ -337,10 +337,6 @@ Partial Class FormFunctions
         Return StrComp(CStr(a), CStr(b), CompareMethod.Binary)
     End Function
 
-    Friend Shared Sub CallSelectedFunction(a As Object)
-        CType(a, FormFunctions).SelectedFunction()
-    End Sub
-
     Friend Shared Function GetFunctionParameters(a As Object) As Object
         Return CType(a, Cydalio.OlapParser.ParserFunction).FunctionParameters
     End Function

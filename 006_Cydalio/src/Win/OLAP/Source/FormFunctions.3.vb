@@ -47,12 +47,12 @@ Namespace Win.OLAP.Source
 
             mvarParserFunction = MyParserFunction
 
-            txtName.Text = mvarParserFunction.Caption
+            txtName.Text = mvarParserFunction.FunctionName
 
             Try
                 ' A caption such as "Top Count - Sales" gives the name "TopCount": the text before
                 ' " -" with all spaces removed. If this fails, the name stays as it was.
-                vstrGridValues = Split(mvarParserFunction.Caption, " -")
+                vstrGridValues = Split(mvarParserFunction.FunctionName, " -")
                 mvarParserFunction.FunctionName = vstrGridValues(0)
                 mvarParserFunction.FunctionName = Replace(mvarParserFunction.FunctionName, " ", "")
             Catch ex As Exception
@@ -101,8 +101,8 @@ Namespace Win.OLAP.Source
                 ParserParameter = mvarParserFunction.FunctionParameters(0)
             End If
 
-            If ParserParameter IsNot Nothing AndAlso Not String.IsNullOrEmpty(ParserParameter.Value) Then
-                vstrCommand = ParserParameter.Value
+            If ParserParameter IsNot Nothing AndAlso Not String.IsNullOrEmpty(ParserParameter.Expression) Then
+                vstrCommand = ParserParameter.Expression
             End If
 
             vblnBetween = False
@@ -111,11 +111,11 @@ Namespace Win.OLAP.Source
                 Select Case mvarParserFunction.FunctionName
                     Case "TopCount", "TopPercent", "TopSum", "BottomCount", "BottomPercent", "BottomSum", "Head", "Tail"
                         If ParserParameter IsNot Nothing Then
-                            numValue.Value = CDec(ParserParameter.Number)
+                            txtValue.Value = CDec(ParserParameter.ValueNumeric)
                         End If
 
                     Case "NonEmpty"
-                        numValue.Value = Decimal.Zero
+                        txtValue.Value = Decimal.Zero
 
                     Case "Order"
                         Try
@@ -131,19 +131,19 @@ Namespace Win.OLAP.Source
                             If ParserParameter IsNot Nothing Then
                                 ' ASC and DESC tick the hierarchical box; BASC and BDESC clear it.
                                 ' Any other value leaves both boxes as they were.
-                                Select Case ParserParameter.SortOrder
+                                Select Case ParserParameter.ValueExpression
                                     Case "ASC"
-                                        chkAscending.Checked = True
-                                        chkHierarchical.Checked = True
+                                        checkAscending.Checked = True
+                                        checkHierarchy.Checked = True
                                     Case "BASC"
-                                        chkAscending.Checked = True
-                                        chkHierarchical.Checked = False
+                                        checkAscending.Checked = True
+                                        checkHierarchy.Checked = False
                                     Case "DESC"
-                                        chkAscending.Checked = False
-                                        chkHierarchical.Checked = True
+                                        checkAscending.Checked = False
+                                        checkHierarchy.Checked = True
                                     Case "BDESC"
-                                        chkAscending.Checked = False
-                                        chkHierarchical.Checked = False
+                                        checkAscending.Checked = False
+                                        checkHierarchy.Checked = False
                                 End Select
                             End If
                         Catch ex As Exception
@@ -151,24 +151,24 @@ Namespace Win.OLAP.Source
 
                     Case "Filter"
                         If ParserParameter IsNot Nothing Then
-                            numValue.Value = CDec(ParserParameter.Number)
+                            txtValue.Value = CDec(ParserParameter.ValueNumeric)
 
                             ' With no operator, the default "Less than" stays selected.
-                            If Not (ParserParameter.Operator = CVFunctionOperator.None) Then
+                            If Not (ParserParameter.Operator = CVFunctionOperator.OperatorNone) Then
                                 Select Case ParserParameter.Operator
-                                    Case CVFunctionOperator.LessThan
+                                    Case CVFunctionOperator.OperatorLess
                                         cmbCondition.SelectedIndex = 0
-                                    Case CVFunctionOperator.LessOrEqual
+                                    Case CVFunctionOperator.OperatorLessOrEqual
                                         cmbCondition.SelectedIndex = 1
-                                    Case CVFunctionOperator.Equal
+                                    Case CVFunctionOperator.OperatorEqual
                                         cmbCondition.SelectedIndex = 2
-                                    Case CVFunctionOperator.EqualOrMore
+                                    Case CVFunctionOperator.OperatorMoreOrEqual
                                         cmbCondition.SelectedIndex = 3
-                                    Case CVFunctionOperator.MoreThan
+                                    Case CVFunctionOperator.OperatorMore
                                         cmbCondition.SelectedIndex = 4
-                                    Case CVFunctionOperator.Different
+                                    Case CVFunctionOperator.OperatorDifferent
                                         cmbCondition.SelectedIndex = 5
-                                    Case CVFunctionOperator.Between
+                                    Case CVFunctionOperator.OperatorBetween
                                         cmbCondition.SelectedIndex = 6
                                         vblnBetween = True
                                 End Select
@@ -219,9 +219,9 @@ Namespace Win.OLAP.Source
             ' vstrCommand is reused here to hold the member expression.
             vstrCommand = ""
 
-            If ParserParameter IsNot Nothing AndAlso ParserParameter.Value IsNot Nothing Then
-                If Not String.Equals(ParserParameter.Expression, String.Empty) Then
-                    vstrCommand = ParserParameter.Expression
+            If ParserParameter IsNot Nothing AndAlso ParserParameter.Expression IsNot Nothing Then
+                If Not String.Equals(ParserParameter.MembersExpression, String.Empty) Then
+                    vstrCommand = ParserParameter.MembersExpression
 
                     If vblnBetween Then
                         vstrFilter = ""

@@ -8,7 +8,7 @@ Partial Public Class FormFunctions
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements Cydalio.Common.IColorSchema
 
-    Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
 
         mvarDialogOk = False
         Me.Close()
@@ -19,7 +19,7 @@ Partial Public Class FormFunctions
 
     End Sub
 
-    Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
         Dim mvarText As String
 

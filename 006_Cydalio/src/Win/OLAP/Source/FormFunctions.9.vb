@@ -17,7 +17,7 @@ Partial Public Class FormFunctions
             If TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(Measure) Then
                 Return CType(TextBoxMeasure.Tag, Measure).Expression
             ElseIf TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(PivotMeasure) Then
-                Return CType(TextBoxMeasure.Tag, PivotMeasure).Expression
+                Return CType(TextBoxMeasure.Tag, PivotMeasure).Name
             ElseIf TextBoxMeasure.Tag IsNot Nothing AndAlso TextBoxMeasure.Tag.GetType Is GetType(CalculatedMember) Then
                 Return CType(TextBoxMeasure.Tag, CalculatedMember).Expression
             Else

@@ -24,20 +24,20 @@ Namespace Win.OLAP.Source
 #Region " Prepare Functions "
         Private Sub PrepareFunctions(Optional ByVal myfunctionname As String = "")
             ' Clearing first keeps repeated calls from listing each function twice.
-            iplFunction.Options.Clear()
+            ComboBoxFunction.Items.Clear()
             ' The options appear in the order they are added, so top functions come first, then
             ' bottom, then head, tail, order, filter and non-empty.
-            iplFunction.Options.Add(New InputOption("TopCount"))
-            iplFunction.Options.Add(New InputOption("TopPercent"))
-            iplFunction.Options.Add(New InputOption("TopSum"))
-            iplFunction.Options.Add(New InputOption("BottomCount"))
-            iplFunction.Options.Add(New InputOption("BottomPercent"))
-            iplFunction.Options.Add(New InputOption("BottomSum"))
-            iplFunction.Options.Add(New InputOption("Head"))
-            iplFunction.Options.Add(New InputOption("Tail"))
-            iplFunction.Options.Add(New InputOption("Order"))
-            iplFunction.Options.Add(New InputOption("Filter"))
-            iplFunction.Options.Add(New InputOption("NonEmpty"))
+            ComboBoxFunction.Items.Add(New InputOption("TopCount"))
+            ComboBoxFunction.Items.Add(New InputOption("TopPercent"))
+            ComboBoxFunction.Items.Add(New InputOption("TopSum"))
+            ComboBoxFunction.Items.Add(New InputOption("BottomCount"))
+            ComboBoxFunction.Items.Add(New InputOption("BottomPercent"))
+            ComboBoxFunction.Items.Add(New InputOption("BottomSum"))
+            ComboBoxFunction.Items.Add(New InputOption("Head"))
+            ComboBoxFunction.Items.Add(New InputOption("Tail"))
+            ComboBoxFunction.Items.Add(New InputOption("Order"))
+            ComboBoxFunction.Items.Add(New InputOption("Filter"))
+            ComboBoxFunction.Items.Add(New InputOption("NonEmpty"))
         End Sub
 #End Region
 
