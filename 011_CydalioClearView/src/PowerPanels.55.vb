@@ -89,7 +89,7 @@ Partial Public Class PowerPanels
         If activePanel Is Nothing Then Return
         If reportSheet Is Nothing Then Return
 
-        multiReport = CType(reportSheet.Report, CVMultiReport)
+        multiReport = CType(reportSheet.OwnerDocument, CVMultiReport)
         If multiReport Is Nothing Then Return
 
         If Not Me.MenuPastePanel.Enabled Then Return

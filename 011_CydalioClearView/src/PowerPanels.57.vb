@@ -65,7 +65,7 @@ Partial Public Class PowerPanels
         If MyPanelGroup Is Nothing Then Exit Sub
         If MyReportSheet Is Nothing Then Exit Sub
 
-        MyReport = MyReportSheet.Report
+        MyReport = MyReportSheet.OwnerDocument
         If MyReport Is Nothing Then Exit Sub
 
         ' Guards the Sheet(0) access below. Only the group's first sheet is ever passed on.
@@ -88,7 +88,7 @@ Partial Public Class PowerPanels
         If MyPanelGroup Is Nothing Then Exit Sub
         If MyReportSheet Is Nothing Then Exit Sub
 
-        MyReport = MyReportSheet.Report
+        MyReport = MyReportSheet.OwnerDocument
         If MyReport Is Nothing Then Exit Sub
 
         If MyPanelGroup.Sheet.Count = 0 Then Exit Sub
@@ -108,7 +108,7 @@ Partial Public Class PowerPanels
         If MyPanelGroup Is Nothing Then Exit Sub
         If MyReportSheet Is Nothing Then Exit Sub
 
-        MyReport = MyReportSheet.Report
+        MyReport = MyReportSheet.OwnerDocument
         If MyReport Is Nothing Then Exit Sub
 
         If MyPanelGroup.Sheet.Count = 0 Then Exit Sub

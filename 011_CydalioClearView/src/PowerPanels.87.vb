@@ -199,10 +199,10 @@ Partial Public Class PowerPanels
             If r Is Nothing Then
                 Return Nothing
             End If
-            If r.DataSource Is Nothing Then
+            If r.SQLTable Is Nothing Then
                 Return Nothing
             End If
-            Return CType(r.DataSource, Cydalio.Win.OLAP.SQLTable)
+            Return CType(r.SQLTable, Cydalio.Win.OLAP.SQLTable)
         End Get
     End Property
 

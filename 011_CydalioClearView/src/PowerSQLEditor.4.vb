@@ -135,15 +135,13 @@ Partial Public Class PowerSQLEditor
         ' The object explorer is built whenever an SQL Server entry exists, even if it lists no
         ' databases.
         Me.mvarSQLDBObjectsSource = New SQLDBObjectsSource()
-        Me.mvarSQLDBObjectsSource.DBConnection = Me.DBConnection
+        Me.mvarSQLDBObjectsSource.DBConnection = Me.mvarDBDatabase
         Me.mvarSQLDBObjectsSource.Dock = DockStyle.Fill
-        Me.mvarSQLDBObjectsSource.SQLTableEvents = Me.SQLBuilder
+        Me.mvarSQLDBObjectsSource.SQLTableEvents = Me
         Me.mvarSQLDBObjectsSource.DBServer = MyDBServer
         Me.ISP_3RightContainer.Controls.Add(Me.mvarSQLDBObjectsSource)
 
         Me.InitialiseExplorers()
-        Me.SQLBuilder.DBConnection = Me.DBConnection
-        Me.MdxEditor.DBConnection = Me.DBConnection
       End If
     Catch ex As Exception
     End Try
