@@ -275,9 +275,20 @@ Partial Public Class AdomdPivotTable
 
 #Region " Distribution analysis "
 
-    ''' <summary>The table's operations: a distribution analysis is run over the grid; the rest go to the base table.</summary>
+    ''' <summary>
+    ''' The table's operations: its graphs redraw (as the base table asks after each display), a
+    ''' distribution analysis is run over the grid; the rest go to the base table.
+    ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
         Select Case MyOperation
+            Case PivotTableOperations.DisplayGraph
+                For Each MyPivotGraph As PivotGraph In Me.PivotGraphs
+                    MyPivotGraph.ExecuteQuery()
+                Next
+            Case PivotTableOperations.DisplayGraph3D
+                For Each MyPivotGraph3D As PivotGraph3D In Me.PivotGraphs3D
+                    MyPivotGraph3D.ExecuteQuery()
+                Next
             Case PivotTableOperations.Distribution_Run
                 Me.RunDistributionAnalysis(MyObject)
             Case Else
