@@ -22,10 +22,10 @@ Partial Public Class AdomdPivotTable
         isControl = (Keys.ControlKey = e.KeyCode)
 
         If isControl Then
-            If Me.SelectedItems.Count > 1 Then
+            If Me.ControlKeySelections.Count > 1 Then
                 ' The first selected item sets the reference level. It is visited again in the
                 ' loop below, so two selected members on one level give parents.Count = 2.
-                cell = Me.SelectedItems(0)
+                cell = Me.ControlKeySelections(0)
 
                 If cell.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                     member = CType(cell, Microsoft.AnalysisServices.AdomdClient.Member)
@@ -35,9 +35,9 @@ Partial Public Class AdomdPivotTable
 
                     parents = New Connectors.Olap.Members
 
-                    If Not Me.SelectedItems Is Nothing AndAlso Me.SelectedItems.Count > 1 Then
+                    If Not Me.ControlKeySelections Is Nothing AndAlso Me.ControlKeySelections.Count > 1 Then
 
-                        For Each sequence In Me.SelectedItems
+                        For Each sequence In Me.ControlKeySelections
                             Select Case True
                                 Case sequence.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
                                     cube = Me.Cube
@@ -64,7 +64,7 @@ Partial Public Class AdomdPivotTable
 
         ' The collected selection is discarded after every key release, whether or not it was
         ' reported.
-        Me.SelectedItems.Clear()
+        Me.ControlKeySelections.Clear()
 
     End Sub
 #End Region
