@@ -43,11 +43,11 @@ Partial Public Class AdomdPivotTable
                         If pchHier.IsParentChildHierarchy Then
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                                Me.ParserQuery.RowAxis.AddRange(pgSet)
+                                mvarParserBuilder.RowParser.AddHierarchy(pgSet)
                                 ' The axis is refreshed after the range is added so the MDX built
                                 ' next reflects the new members.
-                                Me.ParserQuery.RowAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
-                                strQuery = mvarParserBuilder.GetMdx()
+                                mvarParserBuilder.RowParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
+                                strQuery = CStr(mvarParserBuilder)
                                 If Not String.IsNullOrEmpty(strQuery) Then
                                     ExecuteQuery(strQuery, False)
                                 End If
@@ -78,7 +78,7 @@ Partial Public Class AdomdPivotTable
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
                         ' The measure's Parent must be a Hierarchy, or DirectCast throws
                         ' InvalidCastException.
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Parent, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -86,12 +86,12 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
                         ' A named set can span several hierarchies; only the first is taken here.
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Hierarchies(0)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Heirarchies(0)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
@@ -101,9 +101,9 @@ Partial Public Class AdomdPivotTable
                         ' selection, whether or not it is parent-child.
                         pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                            Me.ParserQuery.RowAxis.AddRange(pgSet)
-                            Me.ParserQuery.RowAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
-                            strQuery = mvarParserBuilder.GetMdx()
+                            mvarParserBuilder.RowParser.AddHierarchy(pgSet)
+                            mvarParserBuilder.RowParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
+                            strQuery = CStr(mvarParserBuilder)
                             If Not String.IsNullOrEmpty(strQuery) Then
                                 ExecuteQuery(strQuery, False)
                             End If
@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
                         pgLev = DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel)
                         ' A ParserLevel is resolved back to a cube object first. If it cannot be
                         ' resolved, the drop is ignored.
-                        objectValue = Me.GetParserLevelObject(pgLev)
+                        objectValue = pgLev.Level
                         If objectValue Is Nothing Then Exit Sub
                         pgObj = New Cydalio.OlapParser.ParserObject(objectValue)
 
@@ -127,9 +127,9 @@ Partial Public Class AdomdPivotTable
                 ' parent-child member pick was empty.
                 If pgObj Is Nothing Then Exit Sub
 
-                Me.ParserQuery.RowAxis.Add(pgObj)
-                Me.ParserQuery.RowAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
-                strQuery = mvarParserBuilder.GetMdx()
+                mvarParserBuilder.RowParser.AddParserObject(pgObj)
+                mvarParserBuilder.RowParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Rows, False)
+                strQuery = CStr(mvarParserBuilder)
                 ' An empty MDX string means no query runs and the grid stays as it was.
                 If Not String.IsNullOrEmpty(strQuery) Then
                     ExecuteQuery(strQuery, False)
@@ -146,9 +146,9 @@ Partial Public Class AdomdPivotTable
                             ' passes Page instead.
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                                Me.ParserQuery.ColumnAxis.AddRange(pgSet)
-                                Me.ParserQuery.ColumnAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
-                                strQuery = mvarParserBuilder.GetMdx()
+                                mvarParserBuilder.ColumnParser.AddHierarchy(pgSet)
+                                mvarParserBuilder.ColumnParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
+                                strQuery = CStr(mvarParserBuilder)
                                 If Not String.IsNullOrEmpty(strQuery) Then
                                     ExecuteQuery(strQuery, False)
                                 End If
@@ -171,7 +171,7 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Parent, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -179,11 +179,11 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Hierarchies(0)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Heirarchies(0)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.KPIMember)
@@ -197,9 +197,9 @@ Partial Public Class AdomdPivotTable
                         pgSet = New Cydalio.OlapParser.ParserObjects
                         pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                            Me.ParserQuery.ColumnAxis.AddRange(pgSet)
-                            Me.ParserQuery.ColumnAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
-                            strQuery = mvarParserBuilder.GetMdx()
+                            mvarParserBuilder.ColumnParser.AddHierarchy(pgSet)
+                            mvarParserBuilder.ColumnParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
+                            strQuery = CStr(mvarParserBuilder)
                             If Not String.IsNullOrEmpty(strQuery) Then
                                 ExecuteQuery(strQuery, False)
                             End If
@@ -208,7 +208,7 @@ Partial Public Class AdomdPivotTable
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserLevel)
                         pgLev = DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel)
-                        objectValue = Me.GetParserLevelObject(pgLev)
+                        objectValue = pgLev.Level
                         If objectValue Is Nothing Then Exit Sub
                         pgObj = New Cydalio.OlapParser.ParserObject(objectValue)
 
@@ -219,9 +219,9 @@ Partial Public Class AdomdPivotTable
 
                 If pgObj Is Nothing Then Exit Sub
 
-                Me.ParserQuery.ColumnAxis.Add(pgObj)
-                Me.ParserQuery.ColumnAxis.Refresh(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
-                strQuery = mvarParserBuilder.GetMdx()
+                mvarParserBuilder.ColumnParser.AddParserObject(pgObj)
+                mvarParserBuilder.ColumnParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Columns, False)
+                strQuery = CStr(mvarParserBuilder)
                 If Not String.IsNullOrEmpty(strQuery) Then
                     ExecuteQuery(strQuery, False)
                 End If
@@ -251,7 +251,7 @@ Partial Public Class AdomdPivotTable
                         ColMembers.Add(New Cydalio.OlapParser.ParserObject(MyDataObject))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Parent, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
                         ColMembers.Add(New Cydalio.OlapParser.ParserObject(MyDataObject))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -307,7 +307,7 @@ Partial Public Class AdomdPivotTable
                 ' The filter axis is switched on only after at least one member has been added.
                 Me.ParserQuery.FilterAxis.Active = True
 
-                strQuery = mvarParserBuilder.GetMdx()
+                strQuery = CStr(mvarParserBuilder)
                 If Not String.IsNullOrEmpty(strQuery) Then
                     ExecuteQuery(strQuery, False)
                 End If
@@ -322,12 +322,12 @@ Partial Public Class AdomdPivotTable
                             ' Passes Page so the member pick applies to the point-of-view axis.
                             pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages)
                             If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                                Me.ParserQuery.PovAxis.AddRange(pgSet)
+                                mvarParserBuilder.FilterParser.AddHierarchy(pgSet)
                                 ' The point-of-view axis is validated against the cube instead of
                                 ' being refreshed as rows and columns are. This runs after
                                 ' AddRange so the added members are included in the check.
-                                Me.ParserQuery.PovAxis.Validate(Me.Cube, True)
-                                strQuery = mvarParserBuilder.GetMdx()
+                                mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
+                                strQuery = CStr(mvarParserBuilder)
                                 If Not String.IsNullOrEmpty(strQuery) Then
                                     ExecuteQuery(strQuery, False)
                                 End If
@@ -350,7 +350,7 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Member))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Parent, Cydalio.Connectors.Olap.Hierarchy)
+                        pchDim = DirectCast(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.Measure))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
@@ -358,11 +358,11 @@ Partial Public Class AdomdPivotTable
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.CalculatedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
-                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Hierarchies(0)
+                        pchDim = DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet).Heirarchies(0)
                         pgObj = New Cydalio.OlapParser.ParserObject(DirectCast(MyDataObject, Cydalio.Connectors.Olap.NamedSet))
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.KPIMember)
@@ -374,9 +374,9 @@ Partial Public Class AdomdPivotTable
                         pgSet = New Cydalio.OlapParser.ParserObjects
                         pgSet = GetAddRemoveMembers(pchHier, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexPages)
                         If pgSet IsNot Nothing AndAlso pgSet.Count > 0 Then
-                            Me.ParserQuery.PovAxis.AddRange(pgSet)
-                            Me.ParserQuery.PovAxis.Validate(Me.Cube, True)
-                            strQuery = mvarParserBuilder.GetMdx()
+                            mvarParserBuilder.FilterParser.AddHierarchy(pgSet)
+                            mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
+                            strQuery = CStr(mvarParserBuilder)
                             If Not String.IsNullOrEmpty(strQuery) Then
                                 ExecuteQuery(strQuery, False)
                             End If
@@ -385,7 +385,7 @@ Partial Public Class AdomdPivotTable
 
                     Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserLevel)
                         pgLev = DirectCast(MyDataObject, Cydalio.OlapParser.ParserLevel)
-                        objectValue = Me.GetParserLevelObject(pgLev)
+                        objectValue = pgLev.Level
                         If objectValue Is Nothing Then Exit Sub
                         pgObj = New Cydalio.OlapParser.ParserObject(objectValue)
 
@@ -398,11 +398,11 @@ Partial Public Class AdomdPivotTable
                 ' and runs no query.
                 If pgObj Is Nothing Then Exit Sub
 
-                Me.ParserQuery.PovAxis.Add(pgObj)
+                mvarParserBuilder.FilterParser.AddParserObject(pgObj)
                 ' Validation runs after Add so the new object is checked with the rest of the axis
                 ' before the MDX is built.
-                Me.ParserQuery.PovAxis.Validate(Me.Cube, True)
-                strQuery = mvarParserBuilder.GetMdx()
+                mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
+                strQuery = CStr(mvarParserBuilder)
                 If Not String.IsNullOrEmpty(strQuery) Then
                     ExecuteQuery(strQuery, False)
                 End If
