@@ -108,5 +108,6 @@ Public Enum PivotTableEvents
     EndUpdate
     LayoutChanged
     ResumeHistory
+    MemberDeleted
 End Enum
 End Namespace

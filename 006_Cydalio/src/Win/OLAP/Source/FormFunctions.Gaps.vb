@@ -211,12 +211,19 @@ Namespace Win.OLAP.Source
 
             Select Case MyName
                 Case "Order"
-                    ' ASC/DESC keep the hierarchy; BASC/BDESC break it.
+                    ' The direction goes into a second parameter, where the loader
+                    ' (InitialiseControls) and GetFunctionMdx both read it. ASC/DESC keep the
+                    ' hierarchy; BASC/BDESC break it.
+                    Dim MySort As New ParserFunctionParameter
                     If checkAscending.Checked Then
-                        MyParameter.ValueExpression = If(checkHierarchy.Checked, "ASC", "BASC")
+                        MySort.ValueExpression = If(checkHierarchy.Checked, "ASC", "BASC")
                     Else
-                        MyParameter.ValueExpression = If(checkHierarchy.Checked, "DESC", "BDESC")
+                        MySort.ValueExpression = If(checkHierarchy.Checked, "DESC", "BDESC")
                     End If
+                    mvarParserFunction.FunctionParameters.Clear()
+                    mvarParserFunction.FunctionParameters.Add(MyParameter)
+                    mvarParserFunction.FunctionParameters.Add(MySort)
+                    Exit Sub
 
                 Case "NonEmpty"
 
