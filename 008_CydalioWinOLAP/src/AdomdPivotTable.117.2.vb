@@ -54,8 +54,8 @@ Partial Public Class AdomdPivotTable
                 myPivotCellNote = New PivotCellNote(MyRow, MyColumn, myMeasure.Name, _
                                     myAdomdCell)
 
-                myColumnMemberCount = Me.ColumnMemberCount
-                myRowMemberCount = Me.RowMemberCount
+                myColumnMemberCount = Me.Rows.Fixed
+                myRowMemberCount = Me.Cols.Fixed
 
                 ' Unlike GetCellNoteMembers, headers held as PivotMember are not read here, so
                 ' their members stay out of the note.

@@ -31,7 +31,7 @@ Partial Public Class AdomdPivotTable
                 ' Only a Tag of exactly type CalculatedMember opens the editor. Any other Tag
                 ' is ignored.
                 If .Tag.GetType Is GetType(CalculatedMember) Then
-                    Me.DoCalculatedMemberOperation(PivotTableOperations.EditCalculatedMember, .Tag)
+                    Me.DoCalculatedMemberOperation(PivotTableOperations.CalculatedMember_Edit, .Tag)
 
                 Else
                     Exit Sub

@@ -24,7 +24,7 @@ Partial Public Class AdomdPivotTable
         Dim myColumnMember As Microsoft.AnalysisServices.AdomdClient.Member
 
         If Not ShowToolTips Then Return String.Empty
-        If CurrentCellSet Is Nothing Then Return String.Empty
+        If mvarCellSet Is Nothing Then Return String.Empty
         ' Only positions greater than zero are looked up; zero or negative values give no
         ' tooltip.
         If Not MyMouseRow > 0 Then Return String.Empty

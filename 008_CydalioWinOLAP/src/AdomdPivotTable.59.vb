@@ -77,7 +77,7 @@ Partial Public Class AdomdPivotTable
         ' The collection is always returned, never Nothing. It stays empty when the row has no
         ' header columns.
         Elements = New AdomdMembers
-        MemberCount = Me.RowMemberCount
+        MemberCount = Me.Cols.Fixed
         IncludeMeasure = MyIncludeMeasure
 
         If IncludeMeasure Then

@@ -74,7 +74,7 @@ Partial Public Class AdomdPivotTable
     ''' Lays the cell set out on the grid: one fixed row for each member of a column tuple (the
     ''' column headers), one fixed column for each member of a row tuple (the row headers), the
     ''' row levels' names in the corner, and each cell's formatted value where its row and column
-    ''' meet.
+    ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data.
     ''' </summary>
     Private Sub DisplayCellSet()
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
@@ -100,12 +100,14 @@ Partial Public Class AdomdPivotTable
                 Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyColumnAxis.Positions(MyColumn).Members
                 For MyLevel As Integer = 0 To MyMembers.Count - 1
                     Me(MyLevel, MyHeaderColumns + MyColumn) = MyMembers(MyLevel).Caption
+                    Me.SetUserData(MyLevel, MyHeaderColumns + MyColumn, MyMembers(MyLevel))
                 Next
             Next
             For MyRow As Integer = 0 To If(MyRowAxis Is Nothing, 0, MyRowCount) - 1
                 Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyRowAxis.Positions(MyRow).Members
                 For MyLevel As Integer = 0 To MyMembers.Count - 1
                     Me(MyHeaderRows + MyRow, MyLevel) = MyMembers(MyLevel).Caption
+                    Me.SetUserData(MyHeaderRows + MyRow, MyLevel, MyMembers(MyLevel))
                     If MyRow = 0 AndAlso MyHeaderRows > 0 Then Me(MyHeaderRows - 1, MyLevel) = MyMembers(MyLevel).ParentLevel.Caption
                 Next
             Next
@@ -113,6 +115,7 @@ Partial Public Class AdomdPivotTable
                 For MyColumn As Integer = 0 To MyColumnCount - 1
                     Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(MyRowAxis Is Nothing, mvarCellSet.Cells(MyColumn), mvarCellSet.Cells(MyColumn, MyRow))
                     Me(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn) = If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue)
+                    Me.SetUserData(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, MyCell)
                 Next
             Next
         Finally

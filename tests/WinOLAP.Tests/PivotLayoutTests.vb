@@ -3,7 +3,8 @@ Imports Xunit
 ''' <summary>
 ''' The pivot table runs its query on the ADOMD stand-in's sample cube and lays the cell set out on
 ''' its grid: the column tuples' members as header rows, the row tuples' members as header columns,
-''' the row level's name in the corner and each cell's value where they meet.
+''' the row level's name in the corner and each cell's value where they meet; each header keeps its
+''' member and each value its cell as the grid cell's user data.
 ''' </summary>
 Public Class PivotLayoutTests
 
@@ -18,6 +19,10 @@ Public Class PivotLayoutTests
             Assert.Equal("Year", MyTable(0, 0))
             Assert.Equal({"2023", "2024"}, {CStr(MyTable(1, 0)), CStr(MyTable(2, 0))})
             Assert.Equal({"53,959.00", "41,212.00"}, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1))})
+            ' the cell's user data is what the table's other members read: the member of a header, the cell of a value
+            Assert.Equal("2024", CType(MyTable.GetUserData(2, 0), Microsoft.AnalysisServices.AdomdClient.Member).Caption)
+            Assert.Equal("Sales Amount", CType(MyTable.GetUserData(0, 1), Microsoft.AnalysisServices.AdomdClient.Member).Caption)
+            Assert.Equal(41212.0, CDbl(CType(MyTable.GetUserData(2, 1), Microsoft.AnalysisServices.AdomdClient.Cell).Value))
         End Using
     End Sub
 
