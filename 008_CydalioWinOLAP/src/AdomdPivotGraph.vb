@@ -27,7 +27,7 @@ Partial Public Class AdomdPivotGraph
             Case CurrentMemberGraphType.MultipleDataSerie
                 HasPivotGraphData = Not mvarPivotGraphData Is Nothing
                 If HasPivotGraphData Then
-                    DisplayGraph(mvarPivotGraphData)
+                    MyBase.DisplayGraph()
                 Else
                     ClearGraph()
                 End If

@@ -216,12 +216,62 @@ Partial Public Class AdomdPivotTable
         Return MySmartTable
     End Function
 
-    ''' <summary>A graph of the table's measures with the given settings, owned by this table.</summary>
+    ''' <summary>A graph of the table's measures with the given settings, owned by this table, holding their data.</summary>
     Public Overrides Function GetPivotGraph(ByVal MyPivotGraphSetting As Cydalio.Common.Graph.PivotGraphSetting, ByVal MyPrimaryMeasures As Cydalio.Olap.Data.PivotMeasures, ByVal MySecondaryMeasures As Cydalio.Olap.Data.PivotMeasures) As PivotGraph
         Dim MyPivotGraph As New AdomdPivotGraph(Me, Cydalio.Solutions.CurrentMemberGraphType.MultipleDataSerie)
         If MyPivotGraphSetting IsNot Nothing Then MyPivotGraph.PivotGraphSetting = MyPivotGraphSetting
+        Dim MyPivotGraphData As Cydalio.Olap.Data.PivotGraphData = Cydalio.Olap.Data.PivotGraphData.CreateInstance()
+        Me.FillPivotGraphData(MyPivotGraphData, MyPrimaryMeasures, False)
+        Me.FillPivotGraphData(MyPivotGraphData, MySecondaryMeasures, True)
+        MyPivotGraph.PivotGraphData = MyPivotGraphData
         Return MyPivotGraph
     End Function
+
+    ''' <summary>
+    ''' The graph data of the given measures (the second data of the graph for the secondary ones): one
+    ''' series for each data column holding one of them, named by the column's headers, one point for
+    ''' each data row, labelled by the row's headers, and the least and greatest value.
+    ''' </summary>
+    Private Sub FillPivotGraphData(ByVal MyPivotGraphData As Cydalio.Olap.Data.PivotGraphData, ByVal MyMeasures As Cydalio.Olap.Data.PivotMeasures, ByVal MySecondary As Boolean)
+        If MyMeasures Is Nothing OrElse MyMeasures.Count = 0 OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
+        Dim MyColumns As New List(Of Integer)
+        For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+            For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In MyMeasures
+                If Me.IsCellOfMeasure(0, MyColumn - mvarStartColumn, MyPivotMeasure) Then
+                    MyColumns.Add(MyColumn)
+                    Exit For
+                End If
+            Next
+        Next
+        Dim MyPoints As Integer = Me.Rows.Count - mvarStartRow
+        If MyColumns.Count = 0 OrElse MyPoints <= 0 Then Exit Sub
+        If MySecondary Then MyPivotGraphData.PrepareDataArray2(MyColumns.Count, MyPoints) Else MyPivotGraphData.PrepareDataArray(MyColumns.Count, MyPoints)
+        Dim MyData As Array = If(MySecondary, MyPivotGraphData.Data2, MyPivotGraphData.Data)
+        Dim MyLegends As Cydalio.Olap.Data.PivotGraphLabels = If(MySecondary, MyPivotGraphData.Legends2, MyPivotGraphData.Legends)
+        Dim MyMin As Double = Double.MaxValue, MyMax As Double = Double.MinValue
+        For MySeries As Integer = 0 To MyColumns.Count - 1
+            Dim MyCaption As String = String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumns(MySeries)))))
+            MyLegends.Add(New Cydalio.Olap.Data.PivotGraphLabel(MyCaption, MyColumns(MySeries).ToString(), MySeries + 1))
+            For MyPoint As Integer = 0 To MyPoints - 1
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumns(MySeries) - mvarStartColumn, MyPoint), mvarCellSet.Cells(MyColumns(MySeries) - mvarStartColumn))
+                Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
+                MyData.SetValue(MyValue, MySeries + 1, MyPoint + 1)
+                MyMin = Math.Min(MyMin, MyValue)
+                MyMax = Math.Max(MyMax, MyValue)
+            Next
+        Next
+        If MySecondary Then
+            MyPivotGraphData.MinY2 = MyMin
+            MyPivotGraphData.MaxY2 = MyMax
+        Else
+            For MyPoint As Integer = 0 To MyPoints - 1
+                Dim MyRow As Integer = mvarStartRow + MyPoint
+                MyPivotGraphData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyPoint + 1))
+            Next
+            MyPivotGraphData.MinY = MyMin
+            MyPivotGraphData.MaxY = MyMax
+        End If
+    End Sub
 
     ''' <summary>
     ''' Writes the grid as a Reporting Services report definition (RDL): one text box for each
