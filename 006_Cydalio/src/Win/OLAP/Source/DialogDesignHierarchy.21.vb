@@ -46,9 +46,9 @@ Namespace Win.OLAP.Source
                     ' when it closes. It also runs if ShowDialog throws.
                     Try
                         aDlg.ShowDialog(Me)
-                        If aDlg.Accepted Then
+                        If aDlg.DialogOk Then
                             ' Results are read before the Finally block disposes the dialog.
-                            aParallelPeriods = CType(aDlg.ParallelPeriods, CVParallelPeriods)
+                            aParallelPeriods = CType(aDlg.CVParallelPeriods, CVParallelPeriods)
                         End If
                     Finally
                         If aDlg IsNot Nothing Then
@@ -78,8 +78,8 @@ Namespace Win.OLAP.Source
                     aDlg2 = New DialogParallelPeriod(aTimeMember2, Me.ColorSchema)
                     Try
                         aDlg2.ShowDialog(Me)
-                        If aDlg2.Accepted Then
-                            aParallelPeriod = CType(aDlg2.ParallelPeriods, CVParallelPeriods)
+                        If aDlg2.DialogOk Then
+                            aParallelPeriod = CType(aDlg2.CVParallelPeriods, CVParallelPeriods)
                             aPeriodFound = True
                         End If
                     Finally
@@ -113,8 +113,8 @@ Namespace Win.OLAP.Source
                     aDlg3 = New DialogParallelPeriod(aRangeMember, Me.ColorSchema)
                     Try
                         aDlg3.ShowDialog(Me)
-                        If aDlg3.Accepted Then
-                            aParallelPeriod2 = CType(aDlg3.ParallelPeriods, CVParallelPeriods)
+                        If aDlg3.DialogOk Then
+                            aParallelPeriod2 = CType(aDlg3.CVParallelPeriods, CVParallelPeriods)
                             ' The range is copied on every accept, even when no parallel periods
                             ' were chosen.
                             aRangeMember.Range = aDlg3.Range
@@ -170,7 +170,7 @@ Namespace Win.OLAP.Source
                     aDlg = New DialogSelectLag(Me.ColorSchema)
                     Try
                         aDlg.ShowDialog(Me)
-                        If aDlg.Accepted Then
+                        If aDlg.DialogOk Then
                             ' On accept, aFillLevelGaps records only that the dialog was accepted.
                             aFillLevelGaps = True
                             aNumberOfLags = aDlg.Lags

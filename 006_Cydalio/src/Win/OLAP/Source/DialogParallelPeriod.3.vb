@@ -17,7 +17,7 @@ Partial Public Class DialogParallelPeriod
     Private mvarLevelNames As String = ""
     Private mvarNumbers As String = ""
     Private mvarOptions As String = "Single|Aggregate"
-    Private mvarDefaultAction As Cydalio.Olap.Data.ParallelPeriodOption = Cydalio.Olap.Data.ParallelPeriodOption.Parallel
+    Private mvarDefaultAction As Cydalio.Olap.Data.ParallelPeriodOption = Cydalio.Olap.Data.ParallelPeriodOption.PP_Single
     Private mvarIsPTDDefined As Boolean = False
 
     ''' <summary>
@@ -33,9 +33,9 @@ Partial Public Class DialogParallelPeriod
         ' If a caption lookup fails, the button keeps the text set by InitializeComponent and
         ' construction goes on.
         Try
-            Me.LabelAddFilter.Text = My.Resources.GetPromptCaption(Cydalio.Common.Constants.cvPromptCodeAdd, "Add")
-            Me.LabelRemoveFilter.Text = My.Resources.GetPromptCaption(Cydalio.Common.Constants.cvPromptCodeRemove, "Remove")
-            Me.LabelClearAllFilters.Text = My.Resources.GetPromptCaption(Cydalio.Common.Constants.cvPromptCodeClearAll, "Clear All")
+            Me.LabelAddFilter.Text = My.Resources.PowerPanels.ELEMENT_ADD
+            Me.LabelRemoveFilter.Text = My.Resources.PowerPanels.ELEMENT_REMOVE
+            Me.LabelClearAllFilters.Text = My.Resources.PowerPanels.ELEMENT_CLEAR
         Catch ex As Exception
         End Try
 

@@ -19,10 +19,10 @@ Partial Public Class DialogParallelPeriod
     Implements Cydalio.Common.IColorSchema
 
 
-    Private Sub OnButtonClearAllFilters(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonClearAllFilters(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelClearAllFilters.Click
 
         ' Setting the row count to 1 keeps only the header row and drops every filter condition.
-        HostFlexGrid1.Rows.Count = 1
+        HostFlexGrid1.C1FlexGrid.Rows.Count = 1
         LabelAddFilter.Enabled = True
         LabelRemoveFilter.Enabled = False
         LabelClearAllFilters.Enabled = False
@@ -33,7 +33,7 @@ Partial Public Class DialogParallelPeriod
     End Sub
 
 
-    Private Sub OnButtonRemoveFilter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonRemoveFilter(ByVal sender As Object, ByVal e As System.EventArgs) Handles LabelRemoveFilter.Click
 
         Dim iRow As Integer
         Dim F As C1FlexGrid
@@ -65,9 +65,9 @@ Partial Public Class DialogParallelPeriod
 
         ' Rows.Count - 1 is the number of conditions, so adding is allowed again once it drops
         ' below MAX_FILTER_CONDITIONS.
-        LabelAddFilter.Enabled = ((HostFlexGrid1.Rows.Count - 1) < MAX_FILTER_CONDITIONS)
-        LabelRemoveFilter.Enabled = (HostFlexGrid1.Rows.Count > 1)
-        LabelClearAllFilters.Enabled = (HostFlexGrid1.Rows.Count > 1)
+        LabelAddFilter.Enabled = ((HostFlexGrid1.C1FlexGrid.Rows.Count - 1) < MAX_FILTER_CONDITIONS)
+        LabelRemoveFilter.Enabled = (HostFlexGrid1.C1FlexGrid.Rows.Count > 1)
+        LabelClearAllFilters.Enabled = (HostFlexGrid1.C1FlexGrid.Rows.Count > 1)
 
         Me.UpdateFilters()
         Me.UpdateOKButton()
@@ -91,14 +91,14 @@ Partial Public Class DialogParallelPeriod
             ' disables the button.
             ActionIsAllowed = Me.ButtonOK.Enabled
             If ActionIsAllowed = True Then
-                Me.OnButtonOK(Nothing, EventArgs.Empty)
+                Me.OnButtonOkClick(Nothing, EventArgs.Empty)
             End If
 
         Else
 
             ActionIsAllowed = (KeyWasPressed = Keys.Escape)
             If ActionIsAllowed = True Then
-                Me.OnButtonCancel(Nothing, EventArgs.Empty)
+                Me.OnButtonCancelClick(Nothing, EventArgs.Empty)
             End If
 
         End If
@@ -113,17 +113,17 @@ Partial Public Class DialogParallelPeriod
             Select Case MyValue
 
                 Case Constants.ColorSchemaEnum.Red
-                    Me.RibbonStyle = CType(0, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(0, C1.Win.C1Ribbon.VisualStyle)
                 Case Constants.ColorSchemaEnum.Green
-                    Me.RibbonStyle = CType(4, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(4, C1.Win.C1Ribbon.VisualStyle)
                 Case Constants.ColorSchemaEnum.Blue
-                    Me.RibbonStyle = CType(1, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(1, C1.Win.C1Ribbon.VisualStyle)
                 Case Constants.ColorSchemaEnum.Violet
-                    Me.RibbonStyle = CType(3, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(3, C1.Win.C1Ribbon.VisualStyle)
                 Case Constants.ColorSchemaEnum.Orange
-                    Me.RibbonStyle = CType(5, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(5, C1.Win.C1Ribbon.VisualStyle)
                 Case Constants.ColorSchemaEnum.Yellow
-                    Me.RibbonStyle = CType(2, C1.Win.C1Ribbon.VisualStyle)
+                    Me.VisualStyle = CType(2, C1.Win.C1Ribbon.VisualStyle)
 
             End Select
 
@@ -133,7 +133,7 @@ Partial Public Class DialogParallelPeriod
             Dim ColorStyle As Constants.ColorSchemaEnum
             Dim Value As Integer
 
-            Value = CType(Me.RibbonStyle, Integer)
+            Value = CType(Me.VisualStyle, Integer)
             ' These cases must stay the inverse of the setter's mapping; any other style reads
             ' back as Blue.
             Select Case Value

@@ -10,6 +10,13 @@ Namespace Win.OLAP.Source
     Public Class HostFlexGrid
         Inherits InputControlHost
         ''' <summary>
+        ''' The host is built around a new, empty flexgrid: the designers create it with New, size
+        ''' it and then read its grid through C1FlexGrid.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New(New C1FlexGrid())
+        End Sub
+        ''' <summary>
         ''' Gets the flexgrid in the <see cref="InputControlHost"></see>
         ''' </summary>
         Public ReadOnly Property C1FlexGrid() As C1FlexGrid
