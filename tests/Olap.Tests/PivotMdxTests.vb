@@ -52,6 +52,17 @@ Public Class PivotMdxTests
         Assert.Equal({49026.0, 4933, 38519, 2693, 60, 20, 67, 15}, CellValues(MyCube, MyBuilder.DefaultMdx))
     End Sub
 
+    <Fact>
+    Public Sub ParserBuilder_DefaultQueryPutsAStandardDimensionOnRowsNotTheMeasures()
+        Dim MyCube As Cube = SalesCube()
+        Dim MyBuilder As New ParserBuilder(MyCube)
+        MyBuilder.PrepareDefaultParserObjects()
+        ' The time level and the measures go on columns, the first standard dimension's level on rows.
+        Dim MyRowLevel As Level = CType(MyBuilder.RowParser.ParserObjects.Item(0).ServerObject, Level)
+        Assert.False(MyRowLevel.Hierarchy.Dimension.IsMeasureDimension Or MyRowLevel.Hierarchy.Dimension.IsTimeDimension)
+        Assert.NotEmpty(CellValues(MyCube, MyBuilder.DefaultMdx))
+    End Sub
+
     Private Shared Function SalesCube() As Cube
         Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
         Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)

@@ -417,9 +417,9 @@ Namespace Connectors.Olap
         End Property
         Public ReadOnly Property IsStandardDimension() As Boolean Implements IDimension.IsStandardDimension
             Get
-                ' This depends on the numeric order of DimensionTypeEnum: any value above Unknown
-                ' counts as standard.
-                Return (Me.Type > DimensionTypeEnum.Unknown)
+                ' This depends on the numeric order of DimensionTypeEnum: any value above Measure
+                ' counts as standard (time and measure dimensions have their own tests).
+                Return (Me.Type > DimensionTypeEnum.Measure)
             End Get
         End Property
 
