@@ -20,5 +20,12 @@ Public Enum CurrentMemberGraphType
     MultipleDataSerie
     Percent
     Percentage = Percent
+    ''' <summary>The rank trend table's graphs of its current member (AdomdRankTrendTable.ParsePivotGraphs reads them from a saved query).</summary>
+    Behaviour
+    BehaviourChange
+    BehaviourOverTime
+    BehaviourChangeOverTime
+    Trend
+    TrendChange
 
 End Enum

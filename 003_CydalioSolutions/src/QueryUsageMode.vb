@@ -17,4 +17,7 @@ Public Enum QueryUsageMode
     DAXTable = DAX
     Raw = Pivot
     None = 7
+    ''' <summary>The two modes in which AdomdRankTrendTable.CreateInstance gives a rank trend table.</summary>
+    IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
+    IndividualRankPeriodTrendOfIndividualPerformanceOfAttribute
 End Enum
