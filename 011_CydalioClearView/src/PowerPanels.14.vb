@@ -222,7 +222,7 @@ Partial Public Class PowerPanels
 
         If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
-        MyPivotTable.ExecuteCommand(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
+        MyPivotTable.DoThisOperation(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
 
     End Sub
 

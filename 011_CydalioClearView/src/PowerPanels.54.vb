@@ -107,7 +107,7 @@ Partial Public Class PowerPanels
             ' class two levels down, is skipped.
             If smartPanel.Controls(0).GetType().BaseType Is GetType(Cydalio.Win.OLAP.PivotTable) Then
                 pivotTable = CType(smartPanel.Controls(0), Cydalio.Win.OLAP.PivotTable)
-                If pivotTable.PivotQuery IsNot Nothing Then
+                If pivotTable.PivotCommand IsNot Nothing Then
                     e.Header.PopupMenu.Items.Add(Me.MenuCopyPanelMembers)
                 End If
             End If

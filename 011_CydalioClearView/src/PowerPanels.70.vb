@@ -131,14 +131,13 @@ Partial Public Class PowerPanels
         If ThisPivotTable Is Nothing Then Return
 
         ' This is created before Try, so if the constructor throws there is nothing to dispose.
-        ThisPivotTableOptions = New FormTableOptions(ThisPivotTable, Me.RadPanelBars)
+        ThisPivotTableOptions = New FormTableOptions(ThisPivotTable, Me.ColorSchema)
 
         Try
 
-            ThisPivotTableOptions.LoadOptions()
+            ThisPivotTableOptions.InitialiseControls()
+            ' Accepting the dialog writes the options onto the pivot table itself.
             ThisPivotTableOptions.ShowDialog(Me)
-
-            ThisPivotTableOptions.SaveOptions()
 
         Finally
             ' A form shown with ShowDialog is not disposed when it closes, so it is released here.

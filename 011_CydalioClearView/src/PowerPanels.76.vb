@@ -54,7 +54,7 @@ Partial Public Class PowerPanels
 
         ' Nothing when there is no current panel; the swap is then skipped.
         If pivTable Is Nothing Then Exit Sub
-        pivTable.Operation(PivotTableOperations.Swap)
+        pivTable.DoThisOperation(PivotTableOperations.Swap)
     End Sub
 
 #End Region

@@ -41,13 +41,13 @@ Partial Public Class PowerPanels
                 mvarMyTheme = CInt(mvarMyButton.Tag)
                 Select Case mvarMyTheme
                     Case 0
-                        mvarRankQuadrantGraph.TopLeftColor = RCBQuadrantColor.Color
+                        mvarRankQuadrantGraph.LowHighColor = RCBQuadrantColor.Color
                     Case 1
-                        mvarRankQuadrantGraph.TopRightColor = RCBQuadrantColor.Color
+                        mvarRankQuadrantGraph.HighHighColor = RCBQuadrantColor.Color
                     Case 2
-                        mvarRankQuadrantGraph.BottomLeftColor = RCBQuadrantColor.Color
+                        mvarRankQuadrantGraph.LowLowColor = RCBQuadrantColor.Color
                     Case 3
-                        mvarRankQuadrantGraph.BottomRightColor = RCBQuadrantColor.Color
+                        mvarRankQuadrantGraph.HighLowColor = RCBQuadrantColor.Color
                     Case 4
                         mvarRankQuadrantGraph.AxisColor = RCBQuadrantColor.Color
                 End Select
@@ -60,13 +60,13 @@ Partial Public Class PowerPanels
                 mvarMyTheme = CInt(mvarMyButton.Tag)
                 Select Case mvarMyTheme
                     Case 0
-                        mvarRankQuadrantGraph.TopLeftColor2 = RCBQuadrantColor2.Color
+                        mvarRankQuadrantGraph.LowHighColor2 = RCBQuadrantColor2.Color
                     Case 1
-                        mvarRankQuadrantGraph.TopRightColor2 = RCBQuadrantColor2.Color
+                        mvarRankQuadrantGraph.HighHighColor2 = RCBQuadrantColor2.Color
                     Case 2
-                        mvarRankQuadrantGraph.BottomLeftColor2 = RCBQuadrantColor2.Color
+                        mvarRankQuadrantGraph.LowLowColor2 = RCBQuadrantColor2.Color
                     Case 3
-                        mvarRankQuadrantGraph.BottomRightColor2 = RCBQuadrantColor2.Color
+                        mvarRankQuadrantGraph.HighLowColor2 = RCBQuadrantColor2.Color
                     Case 4
                         mvarRankQuadrantGraph.AxisColor2 = RCBQuadrantColor2.Color
                 End Select
@@ -81,17 +81,17 @@ Partial Public Class PowerPanels
                 mvarMyTheme = CInt(mvarMyButton.Tag)
                 Select Case mvarMyTheme
                     Case 0
-                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.TopLeftColor
-                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.TopLeftColor2
+                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.LowHighColor
+                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.LowHighColor2
                     Case 1
-                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.TopRightColor
-                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.TopRightColor2
+                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.HighHighColor
+                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.HighHighColor2
                     Case 2
-                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.BottomLeftColor
-                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.BottomLeftColor2
+                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.LowLowColor
+                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.LowLowColor2
                     Case 3
-                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.BottomRightColor
-                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.BottomRightColor2
+                        RCBQuadrantColor.Color = mvarRankQuadrantGraph.HighLowColor
+                        RCBQuadrantColor2.Color = mvarRankQuadrantGraph.HighLowColor2
                     Case 4
                         RCBQuadrantColor.Color = mvarRankQuadrantGraph.AxisColor
                         RCBQuadrantColor2.Color = mvarRankQuadrantGraph.AxisColor2

@@ -32,16 +32,16 @@ Partial Public Class PowerPanels
         ' three buttons leaves NodeSize unchanged.
         Select Case True
             Case MySender Is RTBSegAnalysisNodeSizeSmall
-                MySegmentationControl.NodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Small
+                MySegmentationControl.SANodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Small
             Case MySender Is RTBSegAnalysisNodeSizeMedium
-                MySegmentationControl.NodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Medium
+                MySegmentationControl.SANodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Medium
             Case MySender Is RTBSegAnalysisNodeSizeLarge
-                MySegmentationControl.NodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Large
+                MySegmentationControl.SANodeSize = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Large
         End Select
 
         ' The size is read back from the control rather than from the sender, so the checked
         ' button matches the control's value.
-        Select Case SegmentationControl.NodeSize
+        Select Case SegmentationControl.SANodeSize
             Case Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Small
                 RTBSegAnalysisNodeSizeSmall.Checked = True
             Case Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Medium

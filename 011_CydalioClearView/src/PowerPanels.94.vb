@@ -200,7 +200,7 @@ Partial Public Class PowerPanels
                 If myMeasure Is Nothing Then Return
                 ' Explorers and ribbon are refreshed only when the sender still holds a
                 ' segmentation.
-                If Not MySender.Segmentation Is Nothing Then
+                If Not MySender.SAData.Segmentation Is Nothing Then
                     Me.InitialiseExplorers()
                     Me.InitialiseRibbon()
                 End If

@@ -107,7 +107,7 @@ Partial Public Class PowerWindow
 
         ' All three sizes were released above, so a NodeSize outside these cases leaves none
         ' pressed.
-        Select Case Me.SegmentationControl.NodeSize
+        Select Case Me.SegmentationControl.SANodeSize
             Case SANodeSizeEnum.Small
                 RTBSegAnalysisNodeSizeSmall.Pressed = True
             Case SANodeSizeEnum.Medium
