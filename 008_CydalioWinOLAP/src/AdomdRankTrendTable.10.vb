@@ -16,7 +16,7 @@ Partial Public Class AdomdRankTrendTable
         ' Cleared first, so a missing or empty query leaves no graphs from an earlier parse.
         Me.RankQuadrantGraphs.Clear()
         Try
-            Dim xn As Xml.XmlNode = MyPivotQuery
+            Dim xn As Xml.XmlNode = MyPivotQuery.RankQuadrantGraphsNode
             If xn Is Nothing Then Exit Sub
             If xn.ChildNodes Is Nothing Then Exit Sub
             If xn.ChildNodes.Count = 0 Then Exit Sub
@@ -52,7 +52,7 @@ Partial Public Class AdomdRankTrendTable
                         xe = node.Item("QuadrantColors")
                         If xe IsNot Nothing AndAlso Not String.IsNullOrEmpty(xe.InnerText) Then Graph.QuadrantColors = xe.InnerText
                         'add graph query
-                        Me.RankQuadrantGraphs.Add(Graph)
+                        Me.RankQuadrantGraphQueries.Add(Graph)
                     End If
                 End If
             Next
@@ -66,7 +66,7 @@ Partial Public Class AdomdRankTrendTable
         Dim Go As Boolean = Me.PivotGraphQueries.Count > 0
         If Go Then
             For Each Query As Solutions.PivotGraphQuery In Me.PivotGraphQueries
-                Me.OnPropertyChanged(Me, RankTrendTableEvents.AddPivotGraphQuery, Query)
+                Me.OnPropertyChanged(Me, RankTrendTableEvents.AddCurrentMemberGraph, Query)
             Next
             ' TrimExcess only shrinks capacity. The queries stay in the list, so calling this
             ' again raises them again.
@@ -76,35 +76,6 @@ Partial Public Class AdomdRankTrendTable
 #End Region
 
 #Region "Private Function Create Graph Instance"
-    ''' <summary>
-    ''' Returns Nothing when there is no dimension view, no current member, or setup throws.
-    ''' </summary>
-    Public Overrides Function GetPivotGraph(ByVal MyPivotGraphSetting As Cydalio.Common.Graph.PivotGraphSetting, _
-                                            ByVal MyQuery As Solutions.PivotGraphQuery) As PivotGraph
-        Dim Graph As PivotGraph = Nothing
-        If Me.DimensionView Is Nothing Then Return Nothing
-        If Me.DimensionView.CurrentMember Is Nothing Then Return Nothing
-        Try
-            'set graph info
-            Dim NewGraph As New CurrentMemberGraph(Me, MyQuery.Type)
-            NewGraph.SetPivotGraphSetting(MyPivotGraphSetting)
-            Dim MyCVString As New Cydalio.Common.Strings.CVStrings
-            MyCVString.Add(Me.DimensionView.CurrentMember.Caption)
-            NewGraph.SetPivotTable(Me.DimensionView.CurrentMember.PivotTable)
-            NewGraph.Caption = Me.DimensionView.CurrentMember.Caption
-            ' Keyed by the PivotMeasures type name and holds the member caption as a single string
-            ' value.
-            NewGraph.PivotHistoricalData.Add(GetType(Cydalio.Olap.Data.PivotMeasures).Name, GetType(String), MyCVString)
-            ' Added only after every setup step has succeeded, so a failure leaves no half-built
-            ' graph in PivotGraphs.
-            Me.PivotGraphs.Add(NewGraph)
-            Graph = NewGraph
-        Catch ex As Exception
-            Graph = Nothing
-        End Try
-        'return an instance
-        Return Graph
-    End Function
 #End Region
 
 End Class

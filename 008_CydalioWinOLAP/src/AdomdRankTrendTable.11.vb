@@ -12,7 +12,7 @@ Partial Public Class AdomdRankTrendTable
         ' Cleared before parsing, so an empty or missing data source leaves no queries.
         Me.PivotGraphQueries.Clear()
         Try
-            Dim pgqNode As XmlNode = MyPivotQuery.DataSource
+            Dim pgqNode As XmlNode = MyPivotQuery.PivotGraphsNode
             If pgqNode Is Nothing Then Exit Sub
             If pgqNode.ChildNodes Is Nothing Then Exit Sub
             If pgqNode.ChildNodes.Count = 0 Then Exit Sub
@@ -99,7 +99,7 @@ Partial Public Class AdomdRankTrendTable
                     MySetting = New PivotGraphSetting
                     ' A setting that fails to load is dropped, but the query is still added
                     ' without it.
-                    If MySetting.LoadSerialized(xnOption) Then
+                    If MySetting.ParserXMLNode(xnOption) Then
                         pq.PivotGraphSetting = MySetting
                     End If
                 End If

@@ -18,20 +18,6 @@ Partial Public Class CurrentMemberGraph
 
 #Region "Category Axis Information"
 
-    Public Overrides Sub PrepareDataLabels(ByVal MyShow As Boolean)
-        ' Does nothing until graph data exists. Errors from the chart are swallowed, so the label
-        ' setting may silently stay as it was.
-        If Not mvarPivotGraphData Is Nothing Then
-            Try
-
-                Me.ChartSettings.DataLabels.Style.Visible = MyShow
-
-                RefreshDataLabels()
-
-            Catch ex As Exception
-            End Try
-        End If
-    End Sub
 #End Region
 
 #Region "Time Series Graph"
