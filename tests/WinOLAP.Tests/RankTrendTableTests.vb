@@ -1,0 +1,39 @@
+Imports Cydalio.BIAnalysis.RankStability
+Imports Cydalio.OlapParser
+Imports Xunit
+
+''' <summary>
+''' The rank trend table run over the ADOMD stand-in's sample cube: the product categories ranked by
+''' their sales in each quarter of 2023, with each one's latest, greatest, least and average rank.
+''' </summary>
+Public Class RankTrendTableTests
+
+    <Fact>
+    Public Sub TheTableRanksTheRowMembersInEachPeriod()
+        Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS FROM [Sales]")
+            Dim MyCube As Cydalio.Connectors.Olap.Cube = MySample.Table.QueryDataSource.Cube
+            Dim MyData As New RSData(MySample.Table.QueryDataSource)
+            MyData.MeasureData.Add(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
+            MyData.RowData.Add(New ParserObject(MyCube.Dimensions("[Product]").Hierarchies(0).Levels(1)))
+            MyData.StartMemberData.Add(New ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q1]")))
+            MyData.EndMemberData.Add(New ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q4]")))
+            Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = Cydalio.Win.OLAP.AdomdRankTrendTable.CreateInstance(MySample.Table.QueryDataSource, MyData, Cydalio.Solutions.QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand)
+
+            MyTable.ExecuteQuery()
+            Dim MyWatch As Stopwatch = Stopwatch.StartNew()
+            Do While MyTable.IsExecuting AndAlso MyWatch.ElapsedMilliseconds < 10000
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            Loop
+
+            ' Q1: Bikes 10200, Clothing 150, Accessories 40; Q2 to Q4 Accessories sell more than Clothing.
+            Dim MyGrid = Enumerable.Range(0, MyTable.Rows.Count).Select(Function(R) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(C) CStr(MyTable(R, C))))).ToArray()
+            Assert.Equal({"Sales Amount|Q1 2023|Q2 2023|Q3 2023|Q4 2023|RelativeRank|MaxRank|MinRank|AverageRank",
+                          "Bikes|1|1|1|1|1|1|1|1",
+                          "Accessories|3|2|2|2|2|3|2|2.25",
+                          "Clothing|2|3|3|3|3|3|2|2.75"}, MyGrid)
+            Assert.Equal({40.0, 385.0, 110.0, 374.0}, MyData.RSMembers("[Product].[Product].[Category].&[Accessories]").RSTimeMembers.Select(Function(T) T.ActualValue).ToArray())
+        End Using
+    End Sub
+
+End Class
