@@ -71,7 +71,7 @@ Partial Public Class DialogParameter
         'Set some preliminary properties
         Me.SetFormProperties()
 
-        mvarQuery = MyPivotParameter.DataSource
+        mvarQuery = MyPivotParameter.Query
 
         mvarParamId = MyPivotParameter.Id
 

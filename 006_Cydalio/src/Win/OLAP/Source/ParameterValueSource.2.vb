@@ -19,8 +19,8 @@ Partial Public Class ParameterValueSource
         mvarFirstPass = True
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.TblSubstitutionList.Visible = False
-        Me.TblSubstitutionList.Height = 0
+        Me.C1FlexGrid1.Visible = False
+        Me.C1FlexGrid1.Height = 0
     End Sub
 
     Public Property Query() As IQuery
@@ -52,8 +52,8 @@ Partial Public Class ParameterValueSource
         Dim MyFixedColumnStyle As C1.Win.C1FlexGrid.CellStyle
         Dim MyFixedRowStyle As C1.Win.C1FlexGrid.CellStyle
 
-        Me.BtnAddListItem.Enabled = True
-        Me.BtnDeleteListItem.Enabled = False
+        Me.ButtonAddListItem.Enabled = True
+        Me.ButtonDeleteListItem.Enabled = False
 
         MyFixedRowStyle = Me.C1FlexSubstitutionList.Styles("FixedRow")
 
@@ -110,37 +110,7 @@ Partial Public Class ParameterValueSource
 
     End Sub
 
-    Private Sub C1FlexSubstitutionList_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
-
-        ' Each finished cell edit calls ResetSubstitutionList, just as adding and deleting rows
-        ' do.
-        ResetSubstitutionList()
-
-    End Sub
-
-    Private Sub C1FlexSubstitutionList_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim MyDataAvailable As Boolean
-        Dim MyEditableColumn As Boolean
-
-        Me.BtnAddListItem.Enabled = True
-        ' Row 0 is the fixed header, so deleting is possible only with a data row selected.
-        Me.BtnDeleteListItem.Enabled = (C1FlexSubstitutionList.Row > 0)
-
-        ' Editing is switched off first and switched back on only for a data row with a value
-        ' column, so the header row and the number column stay read-only.
-        C1FlexSubstitutionList.AllowEditing = False
-
-        MyDataAvailable = C1FlexSubstitutionList.Row > 0
-
-        If Not MyDataAvailable Then Exit Sub
-
-        MyEditableColumn = C1FlexSubstitutionList.Col > 0
-
-        If MyEditableColumn Then C1FlexSubstitutionList.AllowEditing = True
-
-    End Sub
-
-    Private Sub OnButtonAddListItem(ByVal MySender As System.Object, ByVal e As EventArgs)
+    Private Sub OnButtonAddListItem(ByVal MySender As System.Object, ByVal e As EventArgs) Handles ButtonAddListItem.Click
         Dim MyGrid As C1.Win.C1FlexGrid.C1FlexGrid
 
         MyGrid = C1FlexSubstitutionList
@@ -159,7 +129,7 @@ Partial Public Class ParameterValueSource
         ResetSubstitutionList()
 
     End Sub
-    Private Sub OnButtonDeleteListItem(ByVal MySender As System.Object, ByVal e As EventArgs)
+    Private Sub OnButtonDeleteListItem(ByVal MySender As System.Object, ByVal e As EventArgs) Handles ButtonDeleteListItem.Click
         Dim MyGrid As C1.Win.C1FlexGrid.C1FlexGrid
         Dim MyLast As Integer
         Dim MyRow As Integer

@@ -27,24 +27,24 @@ Partial Public Class ParameterValueSource
         Me.CboValueFields.Text = String.Empty
         Me.CboLabelFields.Text = String.Empty
 
-        If RBQueryOLAP.Checked = True Then
-            If mvarQuery IsNot Nothing AndAlso mvarQuery.Solution IsNot Nothing Then
-                QDS = mvarQuery.Solution.DataSourceClient
+        If RBQueryMDX.Checked = True Then
+            If mvarQuery IsNot Nothing AndAlso mvarQuery.QueryDataSource IsNot Nothing Then
+                QDS = mvarQuery.QueryDataSource.DataSourceClient
                 If QDS IsNot Nothing AndAlso QDS.DataSources.Count > 0 Then
                     For Each DS In QDS.DataSources
-                        If DS.Provider = "MSOLAP" Then
-                            CboDataSources.Items.Add(New ComboItem(DS, DS.Name))
+                        If DS.Type = "MSOLAP" Then
+                            CboDataSources.Items.Add(New ComboItem(DS, DS.DisplayName))
                         End If
                     Next
                 End If
             End If
-        ElseIf RBQueryMDX.Checked = True Then
-            If mvarQuery IsNot Nothing AndAlso mvarQuery.Solution IsNot Nothing Then
-                DSC = mvarQuery.Solution.DataSourceClient
+        ElseIf RBQuerySQL.Checked = True Then
+            If mvarQuery IsNot Nothing AndAlso mvarQuery.QueryDataSource IsNot Nothing Then
+                DSC = mvarQuery.QueryDataSource.DataSourceClient
                 If DSC IsNot Nothing AndAlso DSC.DataSources.Count > 0 Then
                     For Each SqlDS In DSC.DataSources
-                        If SqlDS.Provider = "MSSQL" Then
-                            CboDataSources.Items.Add(New ComboItem(SqlDS, SqlDS.Name))
+                        If SqlDS.Type = "MSSQL" Then
+                            CboDataSources.Items.Add(New ComboItem(SqlDS, SqlDS.DisplayName))
                         End If
                     Next
                 End If
@@ -77,7 +77,7 @@ Partial Public Class ParameterValueSource
         Dim ps As PivotParameterSubstitutionItem
 
         List.Clear()
-        mvarValueSource.Clear()
+        ParamQuery.Reset()
 
         Select Case TabMain.SelectedIndex
             Case 0
@@ -85,21 +85,21 @@ Partial Public Class ParameterValueSource
                 ' rows that fail IsValid are dropped.
                 For I = 1 To C1FlexSubstitutionList.Rows.Count - 1
                     MySub = New PivotParameterSubstitutionItem
-                    MySub.Value = Trim(CStr(C1FlexSubstitutionList(I, 1)))
-                    MySub.Label = Trim(CStr(C1FlexSubstitutionList(I, 2)))
+                    MySub.KeyName = Trim(CStr(C1FlexSubstitutionList(I, 1)))
+                    MySub.DisplayName = Trim(CStr(C1FlexSubstitutionList(I, 2)))
                     If MySub.IsValid Then
                         List.Add(MySub)
                     End If
                 Next
             Case 1
-                mvarValueSource.Query = MdxEditor.Text
+                ParamQuery.CommandText = MdxEditor.Text
                 If CboDataSources.Items.Count > 0 Then
                     tObj = CboDataSources.SelectedItem
                     ' Exact type checks, so subclasses of ComboItem or DataSource are ignored.
                     If tObj.GetType Is GetType(ComboItem) Then
                         ds = CType(tObj, ComboItem)
-                        If ds.Value IsNot Nothing AndAlso ds.Value.GetType Is GetType(DataSource) Then
-                            mvarValueSource.DataSource = New PivotParameterDataSource(CType(ds.Value, DataSource))
+                        If ds.Tag IsNot Nothing AndAlso ds.Tag.GetType Is GetType(DataSource) Then
+                            ParamQuery.DataSource = New PivotParameterDataSource(CType(ds.Tag, DataSource))
                         End If
                     End If
                 End If
@@ -107,10 +107,10 @@ Partial Public Class ParameterValueSource
                 If CboLabelFields.Items.Count > 0 AndAlso CboValueFields.Items.Count > 0 Then
                     If CboLabelFields.SelectedIndex >= 0 AndAlso CboValueFields.SelectedIndex >= 0 Then
                         ps = New PivotParameterSubstitutionItem
-                        ps.Value = CStr(CboValueFields.SelectedItem)
-                        ps.Label = CStr(CboLabelFields.SelectedItem)
+                        ps.KeyName = CStr(CboValueFields.SelectedItem)
+                        ps.DisplayName = CStr(CboLabelFields.SelectedItem)
                         If ps.IsValid Then
-                            mvarValueSource.SubstitutionItem = ps
+                            ParamQuery.Rule = ps
                         End If
                     End If
                 End If
@@ -120,15 +120,15 @@ Partial Public Class ParameterValueSource
 
     End Sub
 
-    Private Sub RBQueryMDX_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RBQueryMDX_CheckedChanged(sender As Object, e As EventArgs) Handles RBQueryMDX.CheckedChanged, RBQuerySQL.CheckedChanged
 
         If mvarFirstPass Then
             Exit Sub
         End If
 
-        If RBQueryOLAP.Checked = True Then
+        If RBQueryMDX.Checked = True Then
             InitialiseControlState()
-        ElseIf RBQueryMDX.Checked = True Then
+        ElseIf RBQuerySQL.Checked = True Then
             InitialiseControlState()
         End If
 

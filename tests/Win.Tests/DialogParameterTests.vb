@@ -1,0 +1,50 @@
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Cydalio.Win.OLAP.Source
+Imports Xunit
+
+''' <summary>
+''' The report parameter dialog under Xvfb: it opens on a parameter's name, substitution, default
+''' mode and default list, and Accept writes the edited form back onto the parameter.
+''' </summary>
+Public Class DialogParameterTests
+
+    Private Shared Function Find(Of T As Control)(MyParent As Control, MyName As String) As T
+        For Each MyChild As Control In MyParent.Controls
+            If MyChild.Name = MyName AndAlso TypeOf MyChild Is T Then Return CType(MyChild, T)
+            Dim MyFound As T = Find(Of T)(MyChild, MyName)
+            If MyFound IsNot Nothing Then Return MyFound
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub AcceptWritesTheEditedFormBackOntoTheParameter()
+        Dim Year As New PivotParameter(Nothing) With {.Name = "Year", .Prompt = "Which year?", .StartPosition = 2,
+            .SubstituteMode = PivotParameterSubstituteEnum.ParamSubstituteAll, .DefaultMode = PivotParameterDefaultEnum.ParamDefaultList}
+        Year.DefaultList.Add(New PivotParameterSubstitutionItem With {.DisplayName = "2024", .KeyName = "[Date].[Year].&[2024]"})
+
+        Using MyDialog As New DialogParameter(Year, ColorSchemaEnum.Blue)
+            MyDialog.Show()
+            Assert.Equal("Year", Find(Of TextBox)(MyDialog, "txtName").Text)
+            Assert.True(Find(Of RadioButton)(MyDialog, "RBSubstitutionAll").Checked)
+            Assert.True(Find(Of RadioButton)(MyDialog, "RBDefaultValuesList").Checked)
+            Dim DefaultGrid As C1.Win.C1FlexGrid.C1FlexGrid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(Find(Of ParameterValueSource)(MyDialog, "PVSDefault"), "C1FlexSubstitutionList")
+            Assert.Equal({"2024", "[Date].[Year].&[2024]"}, {CStr(DefaultGrid(1, 1)), CStr(DefaultGrid(1, 2))})
+
+            Find(Of TextBox)(MyDialog, "txtName").Text = "FiscalYear"
+            Find(Of TextBox)(MyDialog, "txtStartingPosition").Text = "3"
+            Find(Of RadioButton)(MyDialog, "RBAvailableValuesQuery").Checked = True
+            Dim MyBar = MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single()
+            MyBar.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+
+            Assert.True(MyDialog.DialogOk)
+        End Using
+        Assert.Equal("FiscalYear", Year.Name)
+        Assert.Equal(3, Year.StartPosition)
+        Assert.Equal(PivotParameterAvailableEnum.ParamAvailableQuery, Year.AvailableMode)
+        Assert.Equal(PivotParameterDefaultEnum.ParamDefaultList, Year.DefaultMode)
+        Assert.Equal("[Date].[Year].&[2024]", Year.DefaultList.Single().KeyName)
+    End Sub
+
+End Class
