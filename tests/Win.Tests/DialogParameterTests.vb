@@ -47,4 +47,18 @@ Public Class DialogParameterTests
         Assert.Equal("[Date].[Year].&[2024]", Year.DefaultList.Single().KeyName)
     End Sub
 
+    <Fact>
+    Public Sub TheCurrentValueDialogAcceptsTheTypedValue()
+        Dim Year As New PivotParameter(Nothing) With {.Name = "Year"}
+        Using MyDialog As New DialogParameterCurrentValue(Year, ColorSchemaEnum.Blue)
+            MyDialog.Show()
+            Find(Of TextBox)(MyDialog, "txtCurrentValue").Text = " [Date].[Year].&[2025] "
+            Dim MyBar = MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single()
+            MyBar.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+
+            Assert.True(MyDialog.DialogOk)
+            Assert.Equal("[Date].[Year].&[2025]", MyDialog.CurrentValue)
+        End Using
+    End Sub
+
 End Class

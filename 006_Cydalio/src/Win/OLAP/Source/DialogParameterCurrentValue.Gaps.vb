@@ -11,5 +11,21 @@ Namespace Win.OLAP.Source
             Me.Cursor = Cursors.Default
         End Sub
 
+        ' Accept takes the value typed in the current value box; the constructor hides the status
+        ' bar that holds the buttons, so Enter accepts and Escape cancels from the keyboard.
+        Protected Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
+            mvarCurrentValue = txtCurrentValue.Text.Trim()
+            mvarDialogOk = True
+            Me.Close()
+        End Sub
+
+        Private Sub OnFormKeyDown(ByVal MySender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+            If e.KeyCode = Keys.Enter Then
+                OnButtonOkClick(Nothing, EventArgs.Empty)
+            ElseIf e.KeyCode = Keys.Escape Then
+                OnButtonCancelClick(Nothing, EventArgs.Empty)
+            End If
+        End Sub
+
     End Class
 End Namespace
