@@ -344,9 +344,44 @@ Partial Public Class AdomdPivotTable
                 Next
             Case PivotTableOperations.Distribution_Run
                 Me.RunDistributionAnalysis(MyObject)
+            Case PivotTableOperations.Segmentation_Run
+                Me.RunSegmentationAnalysis(MyObject)
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Runs a segmentation over the grid's values: each data cell of the segmentation's measure
+    ''' becomes one of its cells (greatest value first), which its summary then sorts into the
+    ''' default, expected and found segments; a cell whose segment has a style in the grid takes it.
+    ''' </summary>
+    Private Sub RunSegmentationAnalysis(ByVal MyObject As Object)
+        Dim MySegmentation As Cydalio.Olap.Data.Segmentation = TryCast(MyObject, Cydalio.Olap.Data.Segmentation)
+        If MySegmentation Is Nothing OrElse MySegmentation.PivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
+        Me.OnPropertyChanged(Me, PivotTableEvents.Segmentation_Running, MyObject)
+        MySegmentation.SegmentationCells.Clear()
+        For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
+            For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+                If Not Me.IsCellOfMeasure(MyRow - mvarStartRow, MyColumn - mvarStartColumn, MySegmentation.PivotMeasure) Then Continue For
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn - mvarStartColumn, MyRow - mvarStartRow), mvarCellSet.Cells(MyColumn - mvarStartColumn))
+                If MyCell.Value Is Nothing OrElse Not IsNumeric(MyCell.Value) Then Continue For
+                Dim MySegmentationCell As New AdomdSegmentationCell(MySegmentation, MyRow, MyColumn)
+                MySegmentationCell.Value = CDbl(MyCell.Value)
+                MySegmentationCell.Caption = String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C))))
+                MySegmentation.SegmentationCells.Add(MySegmentationCell)
+            Next
+        Next
+        MySegmentation.SegmentationCells.Sort(New Cydalio.Olap.Data.SegmentationCellComparer())
+        MySegmentation.PrepareSegmentSummary()
+        MySegmentation.PrepareDefaultSegmentTypes()
+        MySegmentation.PrepareExpectedSegmentTypes()
+        MySegmentation.PrepareFoundSegmentTypes()
+        For Each MySegmentationCell As Cydalio.Olap.Data.ISegmentationCell In MySegmentation.SegmentationCells
+            Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = If(String.IsNullOrEmpty(MySegmentationCell.Style), Nothing, Me.Styles(MySegmentationCell.Style))
+            If MyStyle IsNot Nothing Then Me.SetCellStyle(MySegmentationCell.Row, MySegmentationCell.Column, MyStyle)
+        Next
+        Me.OnPropertyChanged(Me, PivotTableEvents.Segmentation_Completed, MyObject)
     End Sub
 
     ''' <summary>
