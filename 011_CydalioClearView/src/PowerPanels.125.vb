@@ -86,7 +86,7 @@ Partial Public Class PowerPanels
             ' source while open. The dialog is disposed at End Using, which releases it.
             AddHandler myDialog.OnNewDataSource, AddressOf OnParameterNewDataSource
             myDialog.ShowDialog(Me)
-            myOK = myDialog.Confirmed
+            myOK = myDialog.DialogOk
             If myOK Then
                 ' The parameter is changed only on confirm; a cancelled dialog leaves it
                 ' untouched.
