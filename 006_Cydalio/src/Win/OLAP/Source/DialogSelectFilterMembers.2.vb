@@ -24,8 +24,8 @@ Partial Public Class DialogSelectFilterMembers
         Try
             ' A failure while wiring the buttons is reported and construction continues, so the
             ' dialog can open with the buttons not wired.
-            AddHandler ButtonCancel.Click, AddressOf Form_Cancel
-            AddHandler ButtonOK.Click, AddressOf Form_Ok
+            AddHandler ButtonCancel.Click, AddressOf OnButtonCancelClick
+            AddHandler ButtonOK.Click, AddressOf OnButtonOkClick
         Catch ex As Exception
             ErrorReport(ex)
         End Try
@@ -53,15 +53,15 @@ Partial Public Class DialogSelectFilterMembers
             ' disabled.
             Dim a As Boolean = Not ButtonOK.Enabled
             If Not a Then
-                ' Sender is Nothing here, so Form_Ok must not rely on it.
-                Form_Ok(Nothing, System.EventArgs.Empty)
+                ' Sender is Nothing here, so OnButtonOkClick must not rely on it.
+                OnButtonOkClick(Nothing, System.EventArgs.Empty)
             End If
         Else
             Dim xx As Boolean = (myKey = Keys.Escape)
             If xx Then
-                Form_Cancel(Nothing, System.EventArgs.Empty)
+                OnButtonCancelClick(Nothing, System.EventArgs.Empty)
             ElseIf myKey = Keys.F1 Then
-                Form_Help(Nothing, System.EventArgs.Empty)
+                OnButtonHelpClick(Nothing, System.EventArgs.Empty)
             End If
         End If
     End Sub

@@ -42,23 +42,23 @@ Partial Public Class DialogSelectFilterMembers
                 Dim po As ParserObject
                 For Each po In Me.ParserObjects
 
-                    If po.Member IsNot Nothing Then
+                    If po.ServerObject IsNot Nothing Then
 
                         Select Case True
 
                             ' The type checks are exact, so subclasses of Member or Measure add
                             ' nothing to the caption.
-                            Case po.Member.GetType Is GetType(Member)
+                            Case po.ServerObject.GetType Is GetType(Member)
                                 If str <> String.Empty Then
                                     str = str + ",|"
                                 End If
-                                str = str + CType(po.Member, Member).Name
+                                str = str + CType(po.ServerObject, Member).Name
 
-                            Case po.Member.GetType Is GetType(Measure)
+                            Case po.ServerObject.GetType Is GetType(Measure)
                                 If str <> String.Empty Then
                                     str = str + ",|"
                                 End If
-                                str = str + CType(po.Member, Measure).Name
+                                str = str + CType(po.ServerObject, Measure).Name
 
                         End Select
 
@@ -121,8 +121,8 @@ Partial Public Class DialogSelectFilterMembers
         If mvarIsMultiSelection Then
             Me.ParserObjects.Clear()
 
-            If Me.TreeViewMembers.GetNodeCount(False) > 0 Then
-                Me.AddCheckedNodes(Me.TreeViewMembers.Nodes)
+            If Me.tvAvailableMembers.GetNodeCount(False) > 0 Then
+                Me.AddCheckedNodes(Me.tvAvailableMembers.Nodes)
             End If
         End If
 
@@ -194,30 +194,30 @@ Partial Public Class DialogSelectFilterMembers
             Select Case MyValue
 
                 Case ColorSchemaEnum.Blue
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.AliceBlue
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.Black
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.AliceBlue
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.Black
 
                 Case ColorSchemaEnum.Black
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.Navy
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.Gainsboro
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.Navy
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.Gainsboro
 
                 Case ColorSchemaEnum.Custom
                     ' Custom and Silver share a mid-grey background of 128,128,128 with white
                     ' text.
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.White
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.White
 
                 Case ColorSchemaEnum.Windows7
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.Black
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.White
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.Black
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.White
 
                 Case ColorSchemaEnum.Office2010
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.Navy
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.LightSteelBlue
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.Navy
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.LightSteelBlue
 
                 Case ColorSchemaEnum.Silver
-                    Me.TreeViewMembers.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
-                    Me.TreeViewMembers.ForeColor = System.Drawing.Color.White
+                    Me.tvAvailableMembers.BackColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
+                    Me.tvAvailableMembers.ForeColor = System.Drawing.Color.White
 
             End Select
 
@@ -230,68 +230,6 @@ Partial Public Class DialogSelectFilterMembers
     '***************************************************************************
 
 #Region " Search Members Dialog "
-
-    Private Function SelectLevelMembers(ByRef StartLevel As Level) As Members
-
-        ' With no filter set on the search dialog, the option stays None and Nothing is returned.
-        Dim filterOption As FilterOptionEnum = FilterOptionEnum.None
-        Dim members As Members = Nothing
-
-        ' The search dialog is built for the start level against the current server and is
-        ' disposed in the Finally block, even if showing it throws.
-        Dim dialogSearchMembersComplex As New DialogSearchMembersComplex(StartLevel, Me.Server, False)
-
-        Try
-            dialogSearchMembersComplex.Owner = Me
-
-            If dialogSearchMembersComplex.IsFilterSet Then
-                filterOption = dialogSearchMembersComplex.FilterOption
-            End If
-
-            dialogSearchMembersComplex.ShowDialog()
-
-            Dim option1 As FilterOptionEnum = filterOption
-            Dim memberSearchConditionsSimple As SearchConditions = Nothing
-            Dim memberSearchConditionsComplex As SearchConditions = Nothing
-
-            Select Case option1
-
-                Case FilterOptionEnum.IsChildOf
-                    memberSearchConditionsComplex = dialogSearchMembersComplex.SearchConditions
-
-                    ' Find is only called when at least one condition exists. Otherwise the result
-                    ' stays Nothing rather than an empty collection.
-                    If memberSearchConditionsComplex IsNot Nothing AndAlso memberSearchConditionsComplex.Count > 0 Then
-                        members = StartLevel.Members.Find(memberSearchConditionsComplex)
-                    End If
-
-                Case FilterOptionEnum.None
-
-                Case FilterOptionEnum.IsInLevel
-                    ' IsInLevel ignores the search conditions and takes the members expected for
-                    ' the start level.
-                    members = StartLevel.Members.FindExpectedMembers(StartLevel)
-
-                Case FilterOptionEnum.DoesEqual, FilterOptionEnum.UsesExpression
-                    memberSearchConditionsSimple = dialogSearchMembersComplex.SearchConditions
-
-                    If memberSearchConditionsSimple IsNot Nothing AndAlso memberSearchConditionsSimple.Count > 0 Then
-                        members = StartLevel.Members.Find(memberSearchConditionsSimple)
-                    End If
-
-            End Select
-
-        Finally
-            If dialogSearchMembersComplex IsNot Nothing Then
-                dialogSearchMembersComplex.Dispose()
-            End If
-        End Try
-
-        ' Callers must handle Nothing, which is returned for None, for an unlisted option, and
-        ' when no conditions were given.
-        Return members
-
-    End Function
 
 #End Region
 

@@ -9,58 +9,6 @@ Partial Public Class DialogSelectFilterMembers
     Implements IColorSchema
 
 
-    Private Sub PrepareSelectedMembers(ByVal MyNodes As TreeNodeCollection)
-        Dim FDes As Boolean
-        Dim FMember As Boolean
-        For Each MyNode As TreeNode In MyNodes
-            FDes = MyNode.Checked AndAlso Not (MyNode.Tag Is Nothing)
-            If FDes Then
-                ' The exact runtime type is compared, so a type derived from Member or
-                ' CalculatedMember is not added to the filter.
-                FMember = (MyNode.Tag.GetType Is GetType(Global.Cydalio.Connectors.Olap.Member))
-                If FMember Then
-                    Me.FilterMdx.Add(New ParserObject(CType(MyNode.Tag, Global.Cydalio.Connectors.Olap.Member)))
-                Else
-                    FMember = (MyNode.Tag.GetType Is GetType(CalculatedMember))
-                    If FMember Then
-                        Me.FilterMdx.Add(New ParserObject(CType(MyNode.Tag, CalculatedMember)))
-                    End If
-                End If
-            End If
-            FMember = MyNode.GetNodeCount(False) > 0
-            If FMember Then
-                ' A lone "_node_Dummy_" child marks a branch that was never expanded. Its subtree
-                ' holds no real members, so recursion is skipped there.
-                FDes = (MyNode.GetNodeCount(False) = 1) AndAlso (MyNode.Nodes(0).Text = "_node_Dummy_")
-                If Not FDes Then
-                    PrepareSelectedMembers(MyNode.Nodes)
-                End If
-            End If
-        Next
-    End Sub
-
-    Private Sub UpdateButtonStatus()
-        Dim Mval As Boolean = mvarFirstPass
-        ' While mvarFirstPass is set, the button state is left as it is.
-        If Mval Then
-            Exit Sub
-        End If
-        ' Start disabled so an empty tree or empty MDX leaves Apply off.
-        mvarIsNodeChecked = False
-        Me.btnApply.Enabled = mvarIsNodeChecked
-        Mval = Me.tvAvailableMembers.GetNodeCount(False) > 0
-        If Mval Then
-            mvarMdx = String.Empty
-            PrepareMemberMdx(Me.tvAvailableMembers.Nodes)
-            mvarIsNodeChecked = Not String.IsNullOrEmpty(mvarMdx)
-        End If
-        Me.btnApply.Enabled = mvarIsNodeChecked
-    End Sub
-
-    Private Sub tvAvailableMembers_AfterCheck(MySender As Object, e As TreeViewEventArgs)
-        UpdateButtonStatus()
-    End Sub
-
     Private Sub tvAvailableMembers_AfterExpand(MySender As Object, e As System.Windows.Forms.TreeViewEventArgs)
         Dim myTn As TreeNode = e.Node
         Dim FDummy As Boolean = myTn Is Nothing
@@ -73,58 +21,6 @@ Partial Public Class DialogSelectFilterMembers
         If FDummy Then
             myTn.Collapse()
         End If
-    End Sub
-
-    Private Sub tvAvailableMembers_BeforeExpand(MySender As Object, e As System.Windows.Forms.TreeViewCancelEventArgs)
-        Dim myTn As TreeNode
-        myTn = e.Node
-        Dim FDummy As Boolean
-        Dim FDimension As Boolean
-        FDummy = myTn Is Nothing
-        If FDummy Then
-            Exit Sub
-        End If
-        FDummy = myTn.Tag Is Nothing
-        If FDummy Then
-            Exit Sub
-        End If
-        FDummy = Not (myTn.Nodes.Count = 1)
-        If FDummy Then
-            Exit Sub
-        End If
-        FDummy = Not (myTn.Nodes(0).Text = "_node_Dummy_")
-        If FDummy Then
-            Exit Sub
-        End If
-
-        FDimension = True
-        ' The second "=" is a comparison, so FDummy is True only when the tag is exactly a Level.
-        FDummy = FDimension = (myTn.Tag.GetType Is GetType(Level))
-        If FDummy Then
-            ' The placeholder is removed before loading so it never sits beside real children.
-            myTn.Nodes.Clear()
-            AddLevelMembers(Me.tvAvailableMembers, myTn)
-        Else
-            FDummy = FDimension = (myTn.Tag.GetType Is GetType(Global.Cydalio.Connectors.Olap.Member))
-            If FDummy Then
-                myTn.Nodes.Clear()
-                AddMemberMembers(Me.tvAvailableMembers, myTn)
-            End If
-        End If
-
-    End Sub
-
-    Private Sub tvAvailableMembers_NodeMouseClick(MySender As Object, e As TreeNodeMouseClickEventArgs)
-        Dim Mval As Boolean = mvarIsMultiSelection
-        ' In multi-selection mode the button follows the checked nodes (AfterCheck), not clicks.
-        If Mval Then
-            Exit Sub
-        End If
-        Me.btnApply.Enabled = False
-        mvarSelectedNode = Nothing
-        Me.tvAvailableMembers.SelectedNode = e.Node
-        mvarSelectedNode = e.Node
-        Me.btnApply.Enabled = (Not (mvarSelectedNode Is Nothing)) AndAlso (Not (mvarSelectedNode.Tag Is Nothing))
     End Sub
 
 End Class
