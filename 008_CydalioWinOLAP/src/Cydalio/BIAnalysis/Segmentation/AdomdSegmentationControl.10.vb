@@ -352,15 +352,7 @@ Partial Public Class AdomdSegmentationControl
         Return DirectCast(target, Cydalio.Connectors.Olap.Level).Dimension
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallSaveCurrentMemberGraphs(ByVal target As Object, ByVal query As Object)
-        DirectCast(target, AdomdSegmentationControl).SaveCurrentMemberGraphs(DirectCast(query, SegmentationQuery))
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallClearAllGraphs(ByVal target As Object)
-        DirectCast(target, AdomdSegmentationControl).ClearAllGraphs()
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetSAContainerControl(ByVal target As Object) As Object
