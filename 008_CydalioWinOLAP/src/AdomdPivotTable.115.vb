@@ -17,7 +17,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Public Overrides ReadOnly Property IsSnapshotConnected() As Boolean
         Get
-            Return Me.PivotMdxQuery IsNot Nothing AndAlso Me.mvarCellSet IsNot Nothing
+            Return Me.PivotData IsNot Nothing AndAlso Me.mvarCellSet IsNot Nothing
         End Get
     End Property
 
