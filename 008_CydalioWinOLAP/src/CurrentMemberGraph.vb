@@ -92,11 +92,11 @@ Partial Public Class CurrentMemberGraph
             MyControl = DirectCast(mvarOwner, RankTrendTable)
 
             ' If any exist then remove the graph from the control
-            If MyControl.PivotGrahs.Count > 0 Then
+            If MyControl.PivotGraphs.Count > 0 Then
 
                 ' This is the same rule as for segmentation owners: the graph is removed only
                 ' when the list has entries.
-                MyControl.PivotGrahs.Remove(Me)
+                MyControl.PivotGraphs.Remove(Me)
 
             End If
 
@@ -108,7 +108,7 @@ Partial Public Class CurrentMemberGraph
         Get
 
             ' Return pivotgraph data object
-            If mvarPivotGraphData Is Nothing Then mvarPivotGraphData = New PivotGraphData
+            If mvarPivotGraphData Is Nothing Then mvarPivotGraphData = PivotGraphData.CreateInstance()
 
             Return mvarPivotGraphData
 
@@ -128,76 +128,6 @@ Partial Public Class CurrentMemberGraph
 
 #Region "   Real Pivot Graph Methods   "
 
-    ''' <summary>
-    ''' This only drives tooltips. It does nothing when tooltips are off or no SuperToolTip is
-    ''' set.
-    ''' </summary>
-    Protected Overrides Sub OnPivotGrapMouseMove(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-
-        Dim blnIsTrendRankTable As Boolean
-        Dim blnIsSegmentationControl As Boolean
-        Dim blnIsPivotTable As Boolean
-
-        ' Check if tooltips required
-        If Not Me.ShowToolTips Then Exit Sub
-        If Me.C1SuperTooltip Is Nothing Then Exit Sub
-
-        ' Check if owner set
-        If mvarOwner Is Nothing Then Exit Sub
-
-        ' Check the table case for which we are working with
-        blnIsTrendRankTable = mvarOwner.GetType.BaseType Is GetType(RankTrendTable)
-
-        ' As in ExecuteQuery, only owners whose immediate base class matches are handled.
-        blnIsSegmentationControl = mvarOwner.GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl)
-
-        blnIsPivotTable = mvarOwner.GetType.BaseType Is GetType(PivotTable)
-
-        ' Do different stuff depending on the type of pivot graph being handled
-        If blnIsPivotTable Then
-
-            ' Nothing to do for pivot tables
-
-        ElseIf blnIsSegmentationControl Then
-
-            ' Nothing to do for segmentation controls
-
-        ElseIf blnIsTrendRankTable Then
-
-            ' Work for trend rank table
-            Select Case Me.Type
-
-                Case CurrentMemberGraphType.Rank
-
-                    Call RankMouseMove(MySender, e)
-
-                Case CurrentMemberGraphType.Trend
-
-                    Call TrendMouseMove(MySender, e)
-
-                Case CurrentMemberGraphType.TrendRank
-
-                    Call TrendRankMouseMove(MySender, e)
-
-                Case CurrentMemberGraphType.RankTrend
-
-                    Call RankTrendMouseMove(MySender, e)
-
-                Case CurrentMemberGraphType.ActualValues
-
-                    Call ActualValuesMouseMove(MySender, e)
-
-                Case CurrentMemberGraphType.TrendValues
-
-                    Call TrendValuesMouseMove(MySender, e)
-
-            End Select
-
-        End If
-
-        Exit Sub
-
-    End Sub
 
 #End Region
 
