@@ -47,7 +47,7 @@ Partial Public Class DistributionExplorer
         GridRange.Visible = False
 
         Graph2DRange.Dock = DockStyle.Fill
-        Graph2DRange.Footnote.Alignment = StringAlignment.Near
+        Graph2DRange.Footer.Alignment = StringAlignment.Near
         ' The caller must not be Nothing here, because its legend position is read during
         ' construction.
         Graph2DRange.Legend.Compass = mvarCaller.Graph2DLegendPosition

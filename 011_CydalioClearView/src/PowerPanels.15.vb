@@ -35,15 +35,15 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        If RSBDistributionSelected.Selected Is Nothing Then
+        If RSBDistributionSelected.Tag Is Nothing Then
             Exit Sub
         End If
         ' This is an exact type match, so a type derived from PivotMeasure is rejected as well.
-        If RSBDistributionSelected.Selected.GetType() IsNot GetType(Cydalio.Olap.Data.PivotMeasure) Then
+        If RSBDistributionSelected.Tag.GetType() IsNot GetType(Cydalio.Olap.Data.PivotMeasure) Then
             Exit Sub
         End If
 
-        oMeasure = CType(RSBDistributionSelected.Selected, Cydalio.Olap.Data.PivotMeasure)
+        oMeasure = CType(RSBDistributionSelected.Tag, Cydalio.Olap.Data.PivotMeasure)
         ' Values are computed only on demand, so a measure that already has values is not
         ' recalculated.
         If oMeasure.Values Is Nothing Then

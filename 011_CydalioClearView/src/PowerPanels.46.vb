@@ -206,37 +206,37 @@ Partial Public Class PowerPanels
         ' ** ViewBar
         ' btnGraph3DViewDefault
         '
-        RBGraph3DViewDefault.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.Default)
+        RBGraph3DViewDefault.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.Default)
 
         ' ** ViewBar
         ' btnGraph3DView2D_XY_Neg
         '
-        RBGraph3DViewXY_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XYL2D)
+        RBGraph3DViewXY_2D_Neg.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.XYL2D)
 
         ' ** ViewBar
         ' btnGraph3DView2D_XY_Pos
         '
-        RBGraph3DViewXY_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XYR2D)
+        RBGraph3DViewXY_2D_Pos.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.XYR2D)
 
         ' ** ViewBar
         ' btnGraph3DView2D_XZ_Neg
         '
-        RBGraph3DViewXZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XZL2D)
+        RBGraph3DViewXZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.XZL2D)
 
         ' ** ViewBar
         ' btnGraph3DView2D_XZ_Pos
         '
-        RBGraph3DViewXZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.XZR2D)
+        RBGraph3DViewXZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.XZR2D)
 
         ' ** ViewBar
         ' btnGraph3DView2D_YZ_Neg
         '
-        RBGraph3DViewYZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.YZL2D)
+        RBGraph3DViewYZ_2D_Neg.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.YZL2D)
 
         ' ** ViewBar
         ' btnGraph3DView2D_YZ_Pos
         '
-        RBGraph3DViewYZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.View3D = View3DEnum.YZR2D)
+        RBGraph3DViewYZ_2D_Pos.Pressed = (MyPivotGraph.Chart3D.ChartArea.View.ViewType = View3DEnum.YZR2D)
 
         ' ** ChartBar
         ' btnGraph3DView2D_Boxed

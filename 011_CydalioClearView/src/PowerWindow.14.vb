@@ -130,7 +130,7 @@ Partial Public Class PowerWindow
         AddHandler RTBHighAreaSegments_15.Click, AddressOf OnHighAreaSegments
         AddHandler RTBHighAreaSegments_20.Click, AddressOf OnHighAreaSegments
         AddHandler RTBHighAreaSegments_25.Click, AddressOf OnHighAreaSegments
-        AddHandler RCPHighAreaColor.ColorChanged, AddressOf OnHighAreaColorChanged
+        AddHandler RCPHighAreaColor.SelectedColorChanged, AddressOf OnHighAreaColorChanged
 
     End Sub
     ''' <summary>

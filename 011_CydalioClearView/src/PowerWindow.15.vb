@@ -203,20 +203,20 @@ Partial Public Class PowerWindow
         ' All fourteen buttons share one handler, so it has to use the sender to tell which
         ' statistic changed. The handlers are attached last so that the defaults set above do not
         ' trigger them.
-        AddHandler Me.RBParameters_Mean.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_Median.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_0315_Average.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_1685_Average.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_005_Average.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_195Average.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_Average_STdDev.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_Average_And_StdDev.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_Average_3_StdDev.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_Average_And_3_StdDev.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_20_Maximum.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_40_Maximum.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_60_Maximum.CheckChanged, AddressOf OnDistrbutionParametersChanged
-        AddHandler Me.RBParameters_80_Maximum.CheckChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Mean.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Median.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_0315_Average.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_1685_Average.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_005_Average.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_195Average.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Average_STdDev.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Average_And_StdDev.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Average_3_StdDev.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_Average_And_3_StdDev.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_20_Maximum.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_40_Maximum.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_60_Maximum.CheckedChanged, AddressOf OnDistrbutionParametersChanged
+        AddHandler Me.RBParameters_80_Maximum.CheckedChanged, AddressOf OnDistrbutionParametersChanged
 
         ' The handler for colour changes is attached after SelectedColor has been set, for the
         ' same reason as the parameter handlers.

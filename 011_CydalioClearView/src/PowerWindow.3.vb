@@ -242,8 +242,8 @@ Partial Public Class PowerWindow
         ' Both pickers share one handler, so it must read the sender to know whether the line
         ' or the fill colour changed. Neither colour is set here, so each picker starts at its
         ' default value.
-        AddHandler RCBDataBarsLineColor.ValueChanged, AddressOf OnRBDataBarColorChanged
-        AddHandler RCBDataBarsFillColor.ValueChanged, AddressOf OnRBDataBarColorChanged
+        AddHandler RCBDataBarsLineColor.SelectedColorChanged, AddressOf OnRBDataBarColorChanged
+        AddHandler RCBDataBarsFillColor.SelectedColorChanged, AddressOf OnRBDataBarColorChanged
 
         'ICON SETS
 

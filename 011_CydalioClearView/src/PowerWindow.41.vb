@@ -39,9 +39,9 @@ Partial Class PowerWindow
         ' chart rejects them.
         If Not ctl3D.Chart Is Nothing Then
             Try
-                ctl3D.Chart.ChartArea.View3D.Depth = ctl3D.Settings.Graph.View3D.Depth
-                ctl3D.Chart.ChartArea.View3D.Elevation = ctl3D.Settings.Graph.View3D.Elevation
-                ctl3D.Chart.ChartArea.View3D.Rotation = ctl3D.Settings.Graph.View3D.Rotation
+                ctl3D.Chart.ChartArea.PlotArea.View3D.Depth = ctl3D.Settings.Graph.View3D.Depth
+                ctl3D.Chart.ChartArea.PlotArea.View3D.Elevation = ctl3D.Settings.Graph.View3D.Elevation
+                ctl3D.Chart.ChartArea.PlotArea.View3D.Rotation = ctl3D.Settings.Graph.View3D.Rotation
             Catch ex As Exception
             End Try
         End If
