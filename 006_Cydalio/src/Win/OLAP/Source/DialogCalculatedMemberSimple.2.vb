@@ -69,25 +69,6 @@ Partial Public Class DialogCalculatedMemberSimple
 #End Region ' IColorSchema Implementation
 
 #Region " Public Properties "
-    Public Property Connector() As ConnectorEnum
-        Get
-            Return mvarConnector
-        End Get
-        Set(ByVal Value As ConnectorEnum)
-            mvarConnector = Value
-            ' Each connector selects the image at its own position in the operator icon list, so
-            ' that list's order must follow these cases. A value without a case keeps the previous
-            ' icon.
-            Select Case mvarConnector
-                Case ConnectorEnum.Sum : Me.InputOption11.ImageIndex = 0
-                Case ConnectorEnum.Avergage : Me.InputOption11.ImageIndex = 1
-                Case ConnectorEnum.Product : Me.InputOption11.ImageIndex = 2
-                Case ConnectorEnum.Difference : Me.InputOption11.ImageIndex = 3
-                Case ConnectorEnum.Percentage : Me.InputOption11.ImageIndex = 4
-                Case ConnectorEnum.Ratio : Me.InputOption11.ImageIndex = 5
-            End Select
-        End Set
-    End Property
     Public ReadOnly Property M1() As ParserObjects
         Get
             ' Created on first read, so callers never get Nothing and every read returns the same
@@ -108,7 +89,7 @@ Partial Public Class DialogCalculatedMemberSimple
     End Property
     Public ReadOnly Property MdxCommand() As String
         Get
-            If IsNull(mvarMdxCommand) Then
+            If IsNothing(mvarMdxCommand) Then
                 mvarMdxCommand = String.Empty
             End If
             ' Only the command is trimmed; Mdx1 and Mdx2 are returned as stored.
@@ -117,7 +98,7 @@ Partial Public Class DialogCalculatedMemberSimple
     End Property
     Public ReadOnly Property Mdx1() As String
         Get
-            If IsNull(mvarMdx1) Then
+            If IsNothing(mvarMdx1) Then
                 mvarMdx1 = String.Empty
             End If
             Return mvarMdx1
@@ -125,7 +106,7 @@ Partial Public Class DialogCalculatedMemberSimple
     End Property
     Public ReadOnly Property Mdx2() As String
         Get
-            If IsNull(mvarMdx2) Then
+            If IsNothing(mvarMdx2) Then
                 mvarMdx2 = String.Empty
             End If
             Return mvarMdx2

@@ -13,7 +13,7 @@ Partial Public Class DialogCalculatedMemberSimple
     ''' Keeps the dialog open unless both member sets and both MDX strings exist. The expression is
     ''' stored as pipe-separated tokens, each followed by "|".
     ''' </summary>
-    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
         Dim boResult As Boolean
         Dim iOperation As Integer
@@ -34,7 +34,7 @@ Partial Public Class DialogCalculatedMemberSimple
             boResult = String.IsNullOrEmpty(mvarMdx2)
             If boResult Then Return
 
-            iOperation = ComboBoxOperation.SelectedIndex
+            iOperation = CboOperator.SelectedIndex
 
             ' The operation list index picks the formula. An index outside 0 to 5 leaves the
             ' command empty, so the dialog does not close.
@@ -111,35 +111,35 @@ Partial Public Class DialogCalculatedMemberSimple
                         Return
                     End If
 
-                    boCheck = mvarHierarchy.HasLevels
+                    boCheck = mvarHierarchy.Levels.Count > 0
 
                     ' The member is created only when the hierarchy has levels, and it is attached
                     ' to the first level.
                     If boCheck Then
                         'add a new calculated member
-                        Me.mvarCalculatedMember = New Cydalio.Connectors.Olap.CalculatedMember(CType(mvarHierarchy.Levels.FirstItem, Level))
-                        mvarCalculatedMember.Mdx = mvarMdxCommand
+                        Me.mvarCalculatedMember = New Cydalio.Connectors.Olap.CalculatedMember(mvarHierarchy.Levels(0))
+                        mvarCalculatedMember.Expression = mvarMdxCommand
                         mvarCalculatedMember.Name = GetMemberName()
                         mvarCalculatedMember.Caption = GetMemberCaption()
                     End If
 
-                    boCheck = Not String.IsNullOrEmpty(TextBoxFormatString.Text)
+                    boCheck = Not String.IsNullOrEmpty(cboFormatString.Text)
 
                     If boCheck Then
-                        mvarCalculatedMember.FormatString = TextBoxFormatString.Text
+                        mvarCalculatedMember.FormatString = cboFormatString.Text
                     Else
                         mvarCalculatedMember.FormatString = String.Empty
                     End If
 
                     ' A sort number of 0 means none and is stored as an empty string. A value of 5
                     ' is stored as "5".
-                    boCheck = NumericSortNumber.Value > 0
+                    boCheck = NUDSolveOrder.Value > 0
 
                     If boCheck Then
-                        Dim iSortNumber As Integer = CInt(NumericSortNumber.Value)
-                        mvarCalculatedMember.SortNumber = iSortNumber.ToString()
+                        Dim iSortNumber As Integer = CInt(NUDSolveOrder.Value)
+                        mvarCalculatedMember.SolveOrder = iSortNumber.ToString()
                     Else
-                        mvarCalculatedMember.SortNumber = String.Empty
+                        mvarCalculatedMember.SolveOrder = String.Empty
                     End If
 
                 Catch ex As Exception
@@ -155,7 +155,7 @@ Partial Public Class DialogCalculatedMemberSimple
 
     End Sub
 
-    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
 
         mvarDialogOk = False
 
@@ -164,94 +164,6 @@ Partial Public Class DialogCalculatedMemberSimple
     End Sub
 
     Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-    End Sub
-
-    ''' <summary>
-    ''' Does nothing unless the hierarchy exists and has at least one member.
-    ''' </summary>
-    Private Sub OnButtonSelectM1(ByVal sender As Object, ByVal e As EventArgs)
-
-        Dim boResult As Boolean
-
-        boResult = mvarHierarchy Is Nothing
-        If boResult Then Return
-
-        boResult = mvarHierarchy.Members Is Nothing
-        If boResult Then Return
-
-        'has members?
-        boResult = mvarHierarchy.Members.Count <= 0
-        If boResult Then Return
-
-        Dim m1 As New ParserObjects
-        Dim mdx As String = String.Empty
-        Dim mdx1 As String = String.Empty
-        Dim mdxAggregate As String
-
-        Dim osfm As DialogSelectFilterMembers = New DialogSelectFilterMembers(mvarHierarchy _
-                               , OlapConnection, True)
-
-        Try
-            ' Raises the picker's depth to at least the parser's limit and never lowers it.
-            boResult = osfm.MaxDepth < MdxParser.MaxDepth
-
-            If boResult Then
-                osfm.MaxDepth = MdxParser.MaxDepth
-            End If
-
-            osfm.ImageList = ImageList16
-            osfm.IsM1 = True
-            osfm.ShowDialog(Me)
-
-            boResult = osfm.DialogOk
-
-            If boResult Then
-                'parser objects
-                m1 = osfm.M1
-                mdx = osfm.GetMdx
-                mdx1 = osfm.GetMdxMembers
-            End If
-
-            ' m1 starts empty, so cancelling the picker fails this check and keeps the previous
-            ' selection.
-            boResult = Not m1 Is Nothing AndAlso m1.Count > 0 _
-                       AndAlso Not String.IsNullOrEmpty(mdx) _
-                       AndAlso Not String.IsNullOrEmpty(mdx1)
-
-            If boResult Then
-
-                MdxParser.Mdx = Trim(mdx)
-                MdxParser.Parse(m1)
-
-                mdx1 = Trim(mdx1)
-
-                ' More than one member is wrapped in Aggregate({...}) so the set yields one value
-                ' for the arithmetic.
-                boResult = m1.Count > 1
-
-                If boResult Then
-                    mdxAggregate = String.Empty
-                    mdxAggregate = mdxAggregate & "Aggregate" & vbCrLf
-                    mdxAggregate = mdxAggregate & "(" & vbCrLf
-                    mdxAggregate = mdxAggregate & "{" & vbCrLf
-                    mdxAggregate = mdxAggregate & mdx1 & vbCrLf
-                    mdxAggregate = mdxAggregate & "}" & vbCrLf
-                    mdxAggregate = mdxAggregate & ")" & vbCrLf
-                    mdx1 = mdxAggregate
-                End If
-
-                mvarMdx1 = mdx1
-                mvarM1 = m1
-
-            End If
-
-        Finally
-            ' Runs even when parsing throws, so the picker is always disposed.
-            boResult = Not osfm Is Nothing
-
-            If boResult Then osfm.Dispose()
-        End Try
 
     End Sub
 

@@ -20,75 +20,10 @@ Partial Public Class DialogCalculatedMemberSimple
     Implements IColorSchema
 
 #Region "Events"
-    Private Sub OnButtonSelectM2(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim Name As String
-        Dim Expression As String
-        Dim M2 As ParserObjects
-        Dim Dialog As DialogSelectFilterMembers
-        Dim Result As String
-        Dim bGenerated As Boolean
-
-        If mvarHierarchy Is Nothing Then Exit Sub
-        If mvarHierarchy.Levels Is Nothing Then Exit Sub
-        If mvarHierarchy.Levels.Count <= 0 Then Exit Sub
-
-        M2 = New ParserObjects
-        Name = String.Empty
-        Expression = String.Empty
-
-        Dialog = New DialogSelectFilterMembers(mvarHierarchy, FindForm, True)
-        Try
-            If Dialog.Width < TextBoxM2.Width Then Dialog.Width = TextBoxM2.Width
-            Dialog.ImageList = ImageList16
-            Dialog.MultiSelect = True
-            Dialog.ShowDialog(Me)
-
-            If Dialog.OK Then
-                M2 = Dialog.ParserObjects
-                Name = Dialog.Caption
-                Expression = Dialog.MDX
-            End If
-
-            ' True only when the dialog was confirmed and returned members, a caption and an
-            ' expression; on cancel M2 is empty, so the previous selection stays in place.
-            bGenerated = M2 IsNot Nothing AndAlso M2.Count > 0 AndAlso Not String.IsNullOrEmpty(Name) AndAlso Not String.IsNullOrEmpty(Expression)
-
-            If bGenerated Then
-                TextBoxM2.Text = Trim(Name)
-                ' The Tag keeps the selected members, while mvarMdx2 may hold the wrapped
-                ' expression built below.
-                TextBoxM2.Tag = M2
-                Expression = Trim(Expression)
-
-                ' Several members are combined into one aggregate
-                If M2.Count > 1 Then
-                    Result = String.Empty
-                    ' For members A and B the result is "Aggregate", "(", "{", the expression,
-                    ' "}", ")", one per line, i.e. Aggregate({A, B}).
-                    Result &= "Aggregate" & vbNewLine
-                    Result &= "(" & vbNewLine
-                    Result &= "{" & vbNewLine
-                    Result = Result & Expression & vbNewLine
-                    Result &= "}" & vbNewLine
-                    Result &= ")" & vbNewLine
-                    Expression = Result
-                End If
-
-                ' The expression and member list are set together, so they always describe the
-                ' same selection.
-                mvarMdx2 = Expression
-                mvarM2 = M2
-            End If
-        Finally
-            If Not Dialog Is Nothing Then Dialog.Dispose()
-        End Try
-
-    End Sub
-
-    Private Sub TextBoxM1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBoxM1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxM1.TextChanged, CboOperator.SelectedIndexChanged
         UpdateButtonStatus()
     End Sub
-    Private Sub TextBoxM2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TextBoxM2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxM2.TextChanged
         UpdateButtonStatus()
     End Sub
 
@@ -100,7 +35,7 @@ Partial Public Class DialogCalculatedMemberSimple
         Dim OK As Boolean
 
         OK = False
-        If ComboBoxOperator.SelectedIndex >= 0 Then
+        If CboOperator.SelectedIndex >= 0 Then
             OK = TextBoxM1.Text.Trim().Length > 0
             OK = OK AndAlso TextBoxM2.Text.Trim().Length > 0
         End If
@@ -113,11 +48,11 @@ Partial Public Class DialogCalculatedMemberSimple
 
     End Sub
 
-    Private Sub OnTextBoxName(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnTextBoxName(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxName.TextChanged
         UpdateButtonStatus()
     End Sub
 
-    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim PressedEnter, PressedEscape, PressedF1 As Boolean
         Dim Key As System.Windows.Forms.Keys
 
@@ -129,85 +64,17 @@ Partial Public Class DialogCalculatedMemberSimple
         If PressedEnter Then
             ' Enter must not get past the same checks that keep the OK button disabled.
             If Not ButtonOK.Enabled Then Exit Sub
-            ButtonOK_Click(Nothing, EventArgs.Empty)
+            OnButtonOkClick(Nothing, EventArgs.Empty)
         ElseIf PressedEscape Then
-            ButtonCancel_Click(Nothing, EventArgs.Empty)
+            OnButtonCancelClick(Nothing, EventArgs.Empty)
         ElseIf PressedF1 Then
-            Me.ButtonHelp_Click(Nothing, EventArgs.Empty)
+            Me.OnButtonHelpClick(Nothing, EventArgs.Empty)
         End If
     End Sub
 
-    Private Sub ButtonSelectFormat_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim DialogName As FormFormat
-        Dim bOK As Boolean
-        DialogName = New FormFormat(FindForm)
-        Try
-            DialogName.ShowDialog(Me)
-            bOK = DialogName.OK
-
-            ' Leaving here still runs Finally, so the format form is disposed on cancel too.
-            If Not bOK Then Exit Sub
-
-            FormatBox1.Text = DialogName.Format
-
-        Finally
-            bOK = Not DialogName Is Nothing
-            If bOK Then DialogName.Dispose()
-        End Try
-    End Sub
 #End Region
 
 #Region "Methods"
-
-    Public Sub ShowExtraObjects(ByVal MyCaller As Object)
-        mvarExtraObjects = True
-        mvarCaller = MyCaller
-
-        ' The extra-object controls become visible but stay disabled.
-        LabelExtraObjects.Enabled = False
-        LabelExtraObjects.Visibility = C1.Win.C1InputPanel.Visibility.Visible
-
-        GroupHeaderExtraObjects.Enabled = False
-        GroupHeaderExtraObjects.Visibility = C1.Win.C1InputPanel.Visibility.Visible
-    End Sub
-
-    Private Function IsValidName() As Boolean
-        Dim Name As String
-        Dim Objects As ParserObjects
-        Dim Pivot As PivotTable
-        Dim Item As ParserObject
-        Dim Member As CalculatedMember
-
-        ' Without a caller the name is always rejected.
-        If mvarCaller Is Nothing Then Return False
-
-        Name = TextBoxName.Text
-        Select Case True
-            ' Only a caller whose type derives directly from PivotTable is checked; any other
-            ' caller accepts every name.
-            Case mvarCaller.GetType().BaseType Is GetType(PivotTable)
-                Pivot = CType(mvarCaller, PivotTable)
-                If Pivot.MDXParser Is Nothing Then Return False
-
-                Objects = Pivot.MDXParser.GetObjects(ParserObjectEnum.CalculatedMember)
-                ' With no calculated members defined, any name is accepted.
-                If Objects Is Nothing Then Return True
-                If Objects.Count <= 0 Then Return True
-
-                ' A calculated member with the same name must not exist
-                For Each Item In Objects
-                    ' Only elements whose exact type is CalculatedMember are compared.
-                    If Item.Element IsNot Nothing AndAlso Item.Element.GetType() Is GetType(CalculatedMember) Then
-                        Member = CType(Item.Element, CalculatedMember)
-                        ' The comparison is case-sensitive and the name is not trimmed, so "Sales"
-                        ' and "sales " both count as new.
-                        If String.Equals(Member.Name, Name) Then Return False
-                    End If
-                Next
-        End Select
-
-        Return True
-    End Function
 
 #End Region
 End Class
