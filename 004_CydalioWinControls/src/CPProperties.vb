@@ -77,12 +77,12 @@ Public Enum SuperHeaderTypeEnum
     SHT_OfficeXP
     SHT_Office2
     ' The header types 011's explorer designers name; the ones with no case of their own draw no header.
-    None = SHT_None
     [Default]
     Gradient
     Office2007
     Outlook
     RoundYellow
+    None = SHT_None
 End Enum
 
 #End Region

@@ -10,13 +10,13 @@ Public Enum TabLookEnum
     tbaToolbar
     tbaNavigator
     ' The looks 011's explorer designers name; the control draws the ones with no case of their own as its standard look.
-    [Default] = tbaStandard
     Rectangle
     Office2007
     Dotnet2
     Panel
     VisualStudio
     Gradient
+    [Default] = tbaStandard
 End Enum
 
 #End Region
