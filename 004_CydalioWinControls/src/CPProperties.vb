@@ -82,6 +82,8 @@ Public Enum SuperHeaderTypeEnum
     Office2007
     Outlook
     RoundYellow
+    ClearViewStyle
+    TranslucentVertical
     None = SHT_None
 End Enum
 

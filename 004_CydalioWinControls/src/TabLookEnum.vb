@@ -16,6 +16,7 @@ Public Enum TabLookEnum
     Panel
     VisualStudio
     Gradient
+    Plain
     [Default] = tbaStandard
 End Enum
 
