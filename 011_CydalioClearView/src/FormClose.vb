@@ -27,13 +27,13 @@ Public Class FormClose
         MyBase.New()
         Me.InitializeComponent()
         Try
-            Me.ButtonHelp.Text = PowerPanels.ELEMENT_HELP
-            Me.ButtonOK.Text = PowerPanels.ELEMENT_ACCEPT
-            Me.ButtonCancel.Text = PowerPanels.ELEMENT_CANCEL
-            Me.Text = PowerPanels.ELEMENT_CLOSE
-            Me.GHHeader.Text = PowerPanels.ELEMENT_THANK_YOU_POWERPANELS
-            Me.lblClose.Text = PowerPanels.ELEMENT_POWERPANELS_CLOSED
-            Me.lblSure.Text = PowerPanels.ELEMENT_ARE_YOU_SURE
+            Me.ButtonHelp.Text = My.Resources.PowerPanels.ELEMENT_HELP
+            Me.ButtonOK.Text = My.Resources.PowerPanels.ELEMENT_ACCEPT
+            Me.ButtonCancel.Text = My.Resources.PowerPanels.ELEMENT_CANCEL
+            Me.Text = My.Resources.PowerPanels.ELEMENT_CLOSE
+            Me.GHHeader.Text = My.Resources.PowerPanels.ELEMENT_THANK_YOU_POWERPANELS
+            Me.lblClose.Text = My.Resources.PowerPanels.ELEMENT_POWERPANELS_CLOSED
+            Me.lblSure.Text = My.Resources.PowerPanels.ELEMENT_ARE_YOU_SURE
 
         Catch ex As Exception
 

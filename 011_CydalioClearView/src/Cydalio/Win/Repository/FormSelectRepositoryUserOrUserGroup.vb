@@ -121,7 +121,7 @@ Public Class FormSelectRepositoryUserOrUserGroup
 
         Dim mvarNewNode As TreeNode
 
-        mvarNewNode = New TreeNode(MyUser.Name, 3, 3)
+        mvarNewNode = New TreeNode(MyUser.UserName, 3, 3)
 
         mvarNewNode.Tag = MyUser
         MyParentNode.Nodes.Add(mvarNewNode)

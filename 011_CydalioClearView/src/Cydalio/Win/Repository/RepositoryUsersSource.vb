@@ -185,7 +185,7 @@ Namespace Global.Cydalio.Win.Repository
         ''' the parent first if they are reloading it.
         ''' </summary>
         Friend Sub AddUser(ByVal MyParentNode As System.Windows.Forms.TreeNode, ByVal MyUser As Repositories.User)
-            Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUser.Name, 2, 2)
+            Dim MyResultNode As New System.Windows.Forms.TreeNode(MyUser.UserName, 2, 2)
             MyResultNode.Tag = MyUser
             MyParentNode.Nodes.Add(MyResultNode)
         End Sub
@@ -563,7 +563,7 @@ Namespace Global.Cydalio.Win.Repository
                 Case Me.SelectedNode.Tag.GetType Is GetType(Repositories.User)
                     Dim MyUser As Repositories.User = CType(Me.SelectedNode.Tag, Repositories.User)
                     Dim MyPlaceHolder As Repositories.UserGroup = CType(MyUser.UserGroup, Repositories.UserGroup)
-                    Dim MyName As String = "'" & MyUser.Name & "'"
+                    Dim MyName As String = "'" & MyUser.UserName & "'"
                     MyName &= " will be deleted permanently from the repository."
                     MyFlag = MessageBox.Show(MyName, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No
                     If MyFlag = True Then
