@@ -436,9 +436,25 @@ Namespace C1.Win.C1Command
         Public Property PanelHeaderFont As Font
         Public Property ShowOptionsMenu As Boolean
         Public Property ShowVerticalTextOnCollapse As Boolean
-        Public ReadOnly Property UIStrings As New Dictionary(Of String, String)
+        Public ReadOnly Property UIStrings As New NavBarUIStrings
         Public Property VisualStyle As VisualStyle
         Public Property VisualStyleBase As VisualStyle
+    End Class
+
+    ''' <summary>The bar's own texts by key; Content reads and writes them as "key:text" lines.</summary>
+    Public Class NavBarUIStrings
+        Inherits Dictionary(Of String, String)
+        Public Property Content As String()
+            Get
+                Return Me.Select(Function(p) p.Key & ":" & p.Value).ToArray()
+            End Get
+            Set(value As String())
+                For Each line As String In value
+                    Dim i As Integer = line.IndexOf(":"c)
+                    If i > 0 Then Me(line.Substring(0, i)) = line.Substring(i + 1)
+                Next
+            End Set
+        End Property
     End Class
 
     ''' <summary>A panel's button in the bar: what is set here shows on the bar's button once the panel has joined it.</summary>
