@@ -27,5 +27,11 @@ Public Enum CurrentMemberGraphType
     BehaviourChangeOverTime
     Trend
     TrendChange
+    ''' <summary>The column and bar forms of the rank trend graph and the stacked column graphs, whose presets 011's PowerPanels.PivotGraphSetting picks.</summary>
+    RankTrendColumn
+    RankTrendBar
+    ColumnPercentage
+    ColumnStack
+    ColumnStacked100
 
 End Enum
