@@ -69,7 +69,7 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        multiReport = CType(report.Document, CVMultiReport)
+        multiReport = CType(report.OwnerDocument, CVMultiReport)
         If multiReport Is Nothing Then
             Return
         End If

@@ -197,11 +197,11 @@ Partial Public Class PowerPanels
         Get
             Dim MyView As Cydalio.Win.OLAP.Source.CVReportSheet = Me.CurrentSheet
 
-            ' Returns Nothing when no report sheet is open or the report sheet holds no sheet.
+            ' Returns Nothing when no report sheet is open or the sheet holds no pivot table.
             If MyView Is Nothing Then Return Nothing
 
-            If MyView.Sheet Is Nothing Then Return Nothing
-            Return MyView.Sheet
+            If MyView.PivotTable Is Nothing Then Return Nothing
+            Return MyView.PivotTable
         End Get
 
     End Property
