@@ -26,11 +26,11 @@ Partial Public Class PowerPanels
     myPivotTable = Me.PivotTable
     If myPivotTable IsNot Nothing Then
       ' The parameters strip is shown only when the pivot table has parameters.
-      If myPivotTable.HasParameters Then
+      If myPivotTable.PivotParameters.Count > 0 Then
         ShowParametersStrip(False)
       End If
       ' The ribbon is set up only after the pivot table has been executed.
-      If myPivotTable.IsExecuted Then
+      If myPivotTable.IsDisplayAvailable Then
         InitialiseRibbon()
       End If
     End If
@@ -46,10 +46,10 @@ Partial Public Class PowerPanels
     End If
 
     If MyCurrentReport IsNot Nothing Then
-      Using myParam As New DialogParameter(MyCurrentReport, Solution)
+      Using myParam As New DialogParameter(MyCurrentReport, Me.ColorSchema)
         AddHandler myParam.OnNewDataSource, AddressOf OnParameterNewDataSource
-        myParam.PowerPanel = Me
-        Ok = myParam.ShowForm()
+        myParam.ShowDialog(Me)
+        Ok = myParam.DialogOk
       End Using
       ' Parameters are activated only if the dialog returned True, after the dialog has been
       ' disposed.
