@@ -222,7 +222,7 @@ Partial Public Class PowerPanels
 
         If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
-        MyPivotTable.DoThisOperation(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
+        MyPivotTable.DoThisOperation(PivotTableOperations.Distribution_Run, MyDistributionAnalysis)
 
     End Sub
 

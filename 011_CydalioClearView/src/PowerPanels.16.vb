@@ -172,6 +172,6 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub RunDistribution(ByVal MyDistributionAnalysis As Object, ByVal MyRun As Boolean)
         If Not MyRun OrElse MyDistributionAnalysis Is Nothing OrElse Me.PivotTable Is Nothing Then Exit Sub
-        Me.PivotTable.DoThisOperation(PivotTableOperations.DistributionModule, MyDistributionAnalysis)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.Distribution_Run, MyDistributionAnalysis)
     End Sub
 End Class
