@@ -249,9 +249,9 @@ Namespace Global.Cydalio.ClearView
                         MyPivotGraphSetting = DirectCast(Me, IPivotGraphSettings)(CurrentMemberGraphType.PowerGraph)
                     End If
 
-                    ' CreateGraph may return Nothing, in which case nothing is added to the target
+                    ' GetPivotGraph may return Nothing, in which case nothing is added to the target
                     ' panel.
-                    MyPivotGraph = CType(MySender.CreateGraph(MyPivotGraphSetting, MyPivotMeasures, MyPivotMeasures2), PivotGraph)
+                    MyPivotGraph = CType(MySender.GetPivotGraph(MyPivotGraphSetting, MyPivotMeasures, MyPivotMeasures2), PivotGraph)
 
                     If MyPivotGraph IsNot Nothing Then
                         MyPivotGraph.ImageList16 = ImageList16
@@ -260,7 +260,7 @@ Namespace Global.Cydalio.ClearView
                         ' The graph is attached to its owner panel and added to its contents
                         ' before Execute runs.
                         MyGraphPanel.Controls.Add(MyPivotGraph)
-                        MyPivotGraph.Execute()
+                        MyPivotGraph.ExecuteQuery()
                     End If
 
                 Case PivotTableEvents.AddGraph3D
@@ -332,9 +332,9 @@ Namespace Global.Cydalio.ClearView
                     MyPivotGraph3D = Nothing
 
                     If MyPivotMeasure3D IsNot Nothing Then
-                        MyPivotGraph3D = CType(MySender.CreateGraph3D(MyPivotGraph3DSetting, MyPivotMeasure3D), PivotGraph3D)
+                        MyPivotGraph3D = CType(MySender.GetPivotGraph3D(MyPivotGraph3DSetting, MyPivotMeasure3D), PivotGraph3D)
                     ElseIf MyPivotMeasures3D.Count > 0 Then
-                        MyPivotGraph3D = CType(MySender.CreateGraph3D(MyPivotGraph3DSetting, MyPivotMeasures3D), PivotGraph3D)
+                        MyPivotGraph3D = CType(MySender.GetPivotGraph3D(MyPivotGraph3DSetting, MyPivotMeasures3D), PivotGraph3D)
                     End If
 
                     If MyPivotGraph3D IsNot Nothing Then
@@ -342,7 +342,7 @@ Namespace Global.Cydalio.ClearView
                         MyPivotGraph3D.Initialise()
                         MyPivotGraph3D.SetOwnerPanel(MyGraph3DPanel)
                         MyGraph3DPanel.Controls.Add(MyPivotGraph3D)
-                        MyPivotGraph3D.Execute()
+                        MyPivotGraph3D.ExecuteQuery()
                     End If
 
                 Case PivotTableEvents.ExtendApps
@@ -354,7 +354,7 @@ Namespace Global.Cydalio.ClearView
 
                     ' Spreading a member to linked panels happens only for cascading documents.
                     ' Other documents ignore ExtendApps.
-                    If MyBaseDocument.IsCascading Then
+                    If MyBaseDocument.AllowCascading Then
                         MyReportSheet = CType(GetSheetByPanelID(PanelID), CVReportSheet)
 
                         If MyReportSheet Is Nothing Then
@@ -463,7 +463,7 @@ Namespace Global.Cydalio.ClearView
                 Exit Sub
             End If
 
-            If MyDocument.DocumentState <> CVDocumentEvents.Executed Then
+            If MyDocument.CurrentEvent <> CVDocumentEvents.Executed Then
                 Exit Sub
             End If
 
