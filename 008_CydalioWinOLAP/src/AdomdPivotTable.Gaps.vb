@@ -58,6 +58,15 @@ Partial Public Class AdomdPivotTable
 
 #Region " Display "
 
+    ''' <summary>The number of axes of the cell set the table shows; 0 before a query has ended.</summary>
+    Public Overrides ReadOnly Property AxisCount() As Integer
+        Get
+            If mvarCellSet Is Nothing Then Return 0
+            Return mvarCellSet.Axes.Count
+        End Get
+    End Property
+
+
     Protected NotOverridable Overrides Sub DisplayResultsPivot(Optional ByVal IsInternalQuery As Boolean = False)
         Me.DisplayCellSet()
     End Sub
