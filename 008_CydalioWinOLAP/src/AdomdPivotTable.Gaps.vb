@@ -237,6 +237,34 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
+    ''' The measure's values as a grid for the 3D graph: one row a table row, one column a data
+    ''' column of the measure, headed by their header captions.
+    ''' </summary>
+    Public Overrides Function GetPivotGraphData3D(ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Cydalio.Olap.Data.PivotGraph3DData
+        If MyPivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Return Nothing
+        Dim MyColumns As List(Of Integer) = Enumerable.Range(mvarStartColumn, Me.Cols.Count - mvarStartColumn).Where(Function(C) Me.IsCellOfMeasure(0, C - mvarStartColumn, MyPivotMeasure)).ToList()
+        Dim MyRows As Integer = Me.Rows.Count - mvarStartRow
+        If MyColumns.Count = 0 OrElse MyRows <= 0 Then Return Nothing
+        Dim MyData As Cydalio.Olap.Data.PivotGraph3DData = Cydalio.Olap.Data.PivotGraph3DData.CreateInstance()
+        MyData.PrepareGraphData(MyRows, MyColumns.Count)
+        For MyIndex As Integer = 0 To MyColumns.Count - 1
+            Dim MyColumn As Integer = MyColumns(MyIndex)
+            MyData.Legends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))), MyColumn.ToString(), MyIndex + 1))
+        Next
+        For MyPoint As Integer = 0 To MyRows - 1
+            Dim MyRow As Integer = mvarStartRow + MyPoint
+            MyData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyPoint + 1))
+            For MyIndex As Integer = 0 To MyColumns.Count - 1
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumns(MyIndex) - mvarStartColumn, MyPoint), mvarCellSet.Cells(MyColumns(MyIndex) - mvarStartColumn))
+                Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
+                MyData.Data.SetValue(MyValue, MyPoint + 1, MyIndex + 1)
+                MyData.Max = Math.Max(MyData.Max, MyValue)
+            Next
+        Next
+        Return MyData
+    End Function
+
+    ''' <summary>
     ''' The graph data of the given measures (the second data of the graph for the secondary ones): one
     ''' series for each data column holding one of them, named by the column's headers, one point for
     ''' each data row, labelled by the row's headers, and the least and greatest value.
