@@ -24,8 +24,6 @@ Partial Public Class AdomdPivotTable
             ' Set measures of graph
             Dim uniqueNames As New CVStrings
             uniqueNames.Add(MyPivotMeasure.Name)
-            ' The measure list is keyed by the full type name of PivotMeasures with String
-            ' elements, and holds exactly one unique name.
 
 
             ' Attach data for pivot graph
