@@ -14,10 +14,6 @@ Partial Public Class PowerPanels
 		OnRBCopyPanel(Nothing, System.EventArgs.Empty)
 	End Sub
 
-	Private Sub OnMenuPaste(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-		' As with copy, the paste handler always receives Nothing and EventArgs.Empty.
-		OnRBPastePanel(Nothing, System.EventArgs.Empty)
-	End Sub
 
 
 	Private Sub OnPanelHeaderMenuClick(ByVal MySender As Object, ByVal e As System.EventArgs)

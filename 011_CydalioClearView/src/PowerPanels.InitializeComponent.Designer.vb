@@ -2937,8 +2937,6 @@ Partial Class PowerPanels
         AddHandler Me.RBRenameSheet.Click, AddressOf Me.OnRename
         AddHandler Me.RBCopyPanel.Click, AddressOf Me.OnRBCopyPanel
         AddHandler Me.RBCopyPanelMembers.Click, AddressOf Me.OnRBCopyPanelMembers
-        AddHandler Me.RBPastePanelMembers.Click, AddressOf Me.OnRBPastePanelMembers
-        AddHandler Me.RBPastePanel.Click, AddressOf Me.OnRBPastePanel
         AddHandler Me.RSBConnectToCube.Click, AddressOf Me.OnRSBConnectToCube
         AddHandler Me.RSBStartPage.Click, AddressOf Me.OnRBStartPage
         AddHandler Me.RBStartPageAddReportGroup.Click, AddressOf Me.OnRBStartPageAddReportGroup
@@ -2980,7 +2978,6 @@ Partial Class PowerPanels
         AddHandler Me.RGGraphChartArea.DialogLauncherClick, AddressOf Me.RGGraphChartArea_DialogLauncherClick
         AddHandler Me.RGGraph3DSettings.DialogLauncherClick, AddressOf Me.RGGraph3DSettings_DialogLauncherClick
         AddHandler Me.MenuCopy.Click, AddressOf Me.OnMenuCopy
-        AddHandler Me.MenuPaste.Click, AddressOf Me.OnMenuPaste
         AddHandler Me.MenuClear.Click, AddressOf Me.OnMenuClear
         AddHandler Me.RBPrintPrint.Click, AddressOf Me.OnMenuPrint
         AddHandler Me.RBPrintPreview.Click, AddressOf Me.OnMenuPrintPreview
@@ -3056,7 +3053,6 @@ Partial Class PowerPanels
         Me.MenuPastePanel = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuPastePanel.Name = "MenuPastePanel"
         Me.MenuPastePanel.Text = "Paste Panel"
-        AddHandler Me.MenuPastePanel.Click, AddressOf Me.OnRBPastePanel
         '
         'MenuCopyPanelMembers
         '
@@ -3070,7 +3066,6 @@ Partial Class PowerPanels
         Me.MenuPastePanelMembers = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuPastePanelMembers.Name = "MenuPastePanelMembers"
         Me.MenuPastePanelMembers.Text = "Paste Panel Members"
-        AddHandler Me.MenuPastePanelMembers.Click, AddressOf Me.OnRBPastePanelMembers
         '
         'MenuRenamePanel
         '

@@ -1,0 +1,132 @@
+
+Partial Public Class PowerPanels
+
+' The paste handlers of another design (lead's decision, issue 12): they hand the copied panel or members to
+' CVReportSheet.PastePanel / OnPasteMembers, whose work rests on the sheet's drop pieces 005 left out
+' (ReportPanel.Query/PanelObject exist nowhere); OnMenuPaste only reaches OnRBPastePanel. Their
+' AddHandler lines are not in the InitializeComponent (README: left out).
+
+    Friend Sub OnRBPastePanelMembers(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim bCheck As Boolean
+        bCheck = (RBCopyPanelMembers.Tag Is Nothing)
+        If bCheck Then
+            Exit Sub
+        End If
+        ' This is an exact type match, so a subclass of PPCopyPanel is rejected here.
+        bCheck = (Not RBCopyPanelMembers.Tag.GetType Is GetType(PPCopyPanel))
+        If bCheck Then
+            Exit Sub
+        End If
+        Dim cl As PPCopyPanel = Nothing
+        cl = CType(RBCopyPanelMembers.Tag, PPCopyPanel)
+        bCheck = (cl Is Nothing)
+        If bCheck Then
+            Exit Sub
+        End If
+        bCheck = String.IsNullOrEmpty(cl.PanelID)
+        If bCheck Then
+            Exit Sub
+        End If
+        bCheck = (cl.Tag Is Nothing)
+        If bCheck Then
+            Exit Sub
+        End If
+        ' The payload must be exactly a ParserBuilder, and a subclass is rejected.
+        bCheck = (Not cl.Tag.GetType Is GetType(Cydalio.OlapParser.ParserBuilder))
+        If bCheck Then
+            Exit Sub
+        End If
+        ' This finds the panel the members were copied from, not the current one. The first page
+        ' holding that identifier wins.
+        Dim myPanel As Cydalio.Win.Controls.SmartPanel = Nothing
+        bCheck = (Me.DockingTabFill.TabPages.Count > 0)
+        If bCheck Then
+            Dim p As C1.Win.C1Command.C1DockingTabPage
+            Dim myInterface As Type
+            For Each p In Me.DockingTabFill.TabPages
+                myInterface = p.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
+                bCheck = (Not myInterface Is Nothing AndAlso myInterface.IsInterface)
+                If bCheck Then
+                    Dim myDoc As Cydalio.Win.OLAP.Source.IBaseDocument = p
+                    bCheck = myDoc.IsPanelPresent(cl.PanelID)
+                    If bCheck Then
+                        myPanel = myDoc.GetPanelByID(cl.PanelID)
+                        bCheck = (Not myPanel Is Nothing)
+                        If bCheck Then
+                            Exit For
+                        End If
+                    End If
+                End If
+            Next
+        End If
+        bCheck = (myPanel Is Nothing)
+        If bCheck Then
+            Exit Sub
+        End If
+        ' Nothing is pasted if the source panel has no measures.
+        bCheck = (myPanel.Measures.Count <= 0)
+        If bCheck Then
+            Exit Sub
+        End If
+        ' The target is whichever sheet is current, not the sheet of the source panel.
+        Dim mySheet As Cydalio.Win.OLAP.Source.CVReportSheet = CurrentSheet
+        bCheck = (mySheet Is Nothing)
+        If bCheck Then
+            Exit Sub
+        End If
+        ' The sheet gets a clone, not the stored builder, so the copied selection stays in the tag
+        ' and can be pasted again.
+        mySheet.OnPasteMembers(CType(cl.Tag, Cydalio.OlapParser.ParserBuilder).Clone(False))
+    End Sub
+
+
+    Friend Sub OnRBPastePanel(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim p As SmartPanel
+        Dim objCopyPanelData As PPCopyPanel
+        Dim objReportSheet As CVReportSheet
+        Dim objActiveTab As C1DockingTabPage
+        Dim objType As Type
+        Dim Oldpage As IBaseDocument
+
+        If Me.RBCopyPanel.Tag Is Nothing Then Return
+        ' The check is on the exact runtime type, so an object of a class derived from PPCopyPanel
+        ' is treated as nothing to paste.
+        If Me.RBCopyPanel.Tag.GetType() IsNot GetType(PPCopyPanel) Then Return
+
+        objCopyPanelData = Nothing
+        objCopyPanelData = CType(Me.RBCopyPanel.Tag, PPCopyPanel)
+        If objCopyPanelData Is Nothing Then Return
+        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
+
+        p = Nothing
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabFill.TabPages
+                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
+                If objType IsNot Nothing AndAlso objType.IsInterface Then
+                    Oldpage = CType(objActiveTab, IBaseDocument)
+                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
+                        ' The first open tab whose panel with this ID casts to a SmartPanel wins.
+                        ' If the result is Nothing, the search goes on to the next tab.
+                        p = CType(Oldpage.GetPanelByID(objCopyPanelData.PanelID), SmartPanel)
+                        If p IsNot Nothing Then Exit For
+                    End If
+                End If
+            Next
+        End If
+
+        If p Is Nothing Then Return
+        ' A found panel with no child controls is not pasted.
+        If p.Controls.Count <= 0 Then Return
+
+        objReportSheet = Me.CurrentSheet
+        If objReportSheet Is Nothing Then Return
+
+        objReportSheet.PastePanel(p)
+
+    End Sub
+
+	Private Sub OnMenuPaste(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+		' As with copy, the paste handler always receives Nothing and EventArgs.Empty.
+		OnRBPastePanel(Nothing, System.EventArgs.Empty)
+	End Sub
+End Class
