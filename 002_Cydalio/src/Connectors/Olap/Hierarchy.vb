@@ -382,6 +382,12 @@ Partial Public Class Hierarchy
             Return Me.Dimension.Hierarchies()(Me.Dimension.Hierarchies.Count - 1)
         End Get
     End Property
+    ''' <summary>
+    ''' The most members of one level (or children of one member) the member trees list at once;
+    ''' from this count on they ask the user to pick a subset. 1000 unless set.
+    ''' </summary>
+    Public Property MaxMembers() As Integer = 1000
+
     Public ReadOnly Property Levels() As Levels Implements IHierarchy.Levels
         Get
             ' Created on first read, so Levels is never Nothing after that. Callers can add to the

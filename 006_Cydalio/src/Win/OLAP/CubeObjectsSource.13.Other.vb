@@ -146,5 +146,62 @@ Partial Public Class CubeObjectsSource
         Catch ex As Exception
         End Try
     End Sub
+' Moved out of CubeObjectsSource.13.vb: SelectLevelMembers as written for another member search dialog (Designer, Execute, SearchOption,
+' IncludeMode, a connector name) and member source (db.GetMembers, FilterOptionEnum All/Simple/Advanced/Complex); CubeObjectsSource.Gaps.vb
+' writes it plainly over DialogSearchMembersComplex.
+    ''' <summary>
+    ''' Opens the member search dialog on the level. Returns Nothing when the dialog is cancelled or
+    ''' gives no search conditions.
+    ''' </summary>
+    Protected Overridable Function SelectLevelMembers(ByRef MyStartLevel As Level) As Cydalio.Connectors.Olap.Members
+        Dim MyMembers As Cydalio.Connectors.Olap.Members = Nothing
+        Dim SearchType As FilterOptionEnum = FilterOptionEnum.None
+        Dim EditVar As Cydalio.Win.OLAP.Source.DialogSearchMembersComplex
+        Dim IncludeMode As Integer
+        Dim MyConditions As SearchConditions
+        Dim MyComplexConditions As SearchConditions
+
+        EditVar = New Cydalio.Win.OLAP.Source.DialogSearchMembersComplex(MyStartLevel, ConnectorName, False)
+        Try
+            EditVar.Designer = Me
+            ' SearchType stays None when Execute returns False, so a cancelled dialog fetches
+            ' nothing.
+            If EditVar.Execute() Then
+                SearchType = CType(EditVar.SearchOption, FilterOptionEnum)
+            End If
+            IncludeMode = EditVar.IncludeMode
+
+            Select Case SearchType
+                Case FilterOptionEnum.None
+                Case FilterOptionEnum.All
+                    ' The wait and normal notices bracket only the fetch, so the status bar shows
+                    ' busy while the members load.
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextWait, Nothing)
+                    MyMembers = db.GetMembers(MyStartLevel)
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextNormal, Nothing)
+                Case FilterOptionEnum.Simple, FilterOptionEnum.Advanced
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextWait, Nothing)
+                    MyConditions = EditVar.SearchConditions
+                    ' A Nothing or empty condition set fetches nothing and returns Nothing.
+                    If Not (MyConditions Is Nothing) AndAlso MyConditions.Count > 0 Then
+                        MyMembers = db.GetMembers(MyConditions)
+                    End If
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextNormal, Nothing)
+                Case FilterOptionEnum.Complex
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextWait, Nothing)
+                    MyComplexConditions = EditVar.SearchConditions
+                    If Not (MyComplexConditions Is Nothing) AndAlso MyComplexConditions.Count > 0 Then
+                        MyMembers = db.GetMembers(MyComplexConditions)
+                    End If
+                    OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextNormal, Nothing)
+            End Select
+
+        Finally
+            ' The dialog is disposed even if the fetch throws.
+            If Not (EditVar Is Nothing) Then EditVar.Dispose()
+        End Try
+        Return MyMembers
+
+    End Function
 End Class
 End Namespace

@@ -31,10 +31,10 @@ Namespace Win.OLAP
         ''' levels) and its measures. The tree stays empty without a cube or a licence.
         ''' </summary>
         Public Overridable Sub InitialiseControlState()
-            If Me.DesignMode OrElse Me.LicenseExpired Then Exit Sub
+            If Me.DesignMode Then Exit Sub
             Me.SelectedNode = Nothing
             Me.Nodes.Clear()
-            If mvarCube Is Nothing Then Exit Sub
+            If mvarCube Is Nothing OrElse Me.LicenseExpired Then Exit Sub
             Me.BeginUpdate()
             NodeCube = New TreeNode(mvarCube.Name, 34, 34)
             NodeCube.Tag = mvarCube
@@ -148,6 +148,39 @@ Namespace Win.OLAP
                 MySetNode.Tag = MyNamedSet
                 MyNode.Nodes.Add(MySetNode)
             Next
+        End Sub
+
+        ''' <summary>
+        ''' What the constructor sets up before its own settings: the popup menu the context menus
+        ''' fill, shown on the tree, and the tree's own events (a node that opened on nothing real
+        ''' closes again; leaving the tree and releasing the mouse go to their handlers).
+        ''' </summary>
+        Private Sub InitializeComponent()
+            Me.PopupMenu = New ContextMenuStrip()
+            Me.ContextMenuStrip = Me.PopupMenu
+            AddHandler Me.AfterExpand, AddressOf OnDimensionSourceAfterExpand
+            AddHandler Me.Leave, AddressOf OnDimensionSourceLeave
+            AddHandler Me.MouseUp, AddressOf OnDimensionSourceMouseUp
+        End Sub
+
+        ''' <summary>
+        ''' The members of a level too large to list whole: the member search dialog opens on the
+        ''' level, and the members it finds come back (Nothing when it is cancelled). The status bar
+        ''' shows busy while it runs.
+        ''' </summary>
+        Protected Overridable Function SelectLevelMembers(ByRef MyStartLevel As Level) As Members
+            Using MySearch As New Cydalio.Win.OLAP.Source.DialogSearchMembersComplex(MyStartLevel, Me.ColorSchema)
+                OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextWait, Nothing)
+                MySearch.ShowDialog(Me)
+                OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.StatusChangeStatusBarTextNormal, Nothing)
+                If Not MySearch.DialogOk Then Return Nothing
+                Return MySearch.Members
+            End Using
+        End Function
+
+        ''' <summary>Rebuilds the tree from the cube the control now holds (empty without one).</summary>
+        Public Sub RefreshCube()
+            InitialiseControlState()
         End Sub
 
     End Class
