@@ -178,6 +178,31 @@ Namespace Win.OLAP
             End Using
         End Function
 
+        ''' <summary>
+        ''' The Refresh menu (and the create, edit and delete menus after a change): the tree is
+        ''' built again from the cube, and the node that was selected is selected again when it is
+        ''' still there (found by its text along the same path).
+        ''' </summary>
+        Protected Overridable Sub OnMenuRefresh(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+            Dim MyPath As String = If(Me.SelectedNode Is Nothing, Nothing, Me.SelectedNode.FullPath)
+            Me.Cursor = Cursors.WaitCursor
+            Try
+                RefreshCube()
+                If Not String.IsNullOrEmpty(MyPath) Then
+                    Dim MyNodes As TreeNodeCollection = Me.Nodes
+                    Dim MyNode As TreeNode = Nothing
+                    For Each MyText As String In MyPath.Split(New String() {Me.PathSeparator}, StringSplitOptions.None)
+                        MyNode = MyNodes.Cast(Of TreeNode)().FirstOrDefault(Function(n) n.Text = MyText)
+                        If MyNode Is Nothing Then Exit For
+                        MyNodes = MyNode.Nodes
+                    Next
+                    If MyNode IsNot Nothing Then Me.SelectedNode = MyNode
+                End If
+            Finally
+                Me.Cursor = Cursors.Default
+            End Try
+        End Sub
+
         ''' <summary>Rebuilds the tree from the cube the control now holds (empty without one).</summary>
         Public Sub RefreshCube()
             InitialiseControlState()
