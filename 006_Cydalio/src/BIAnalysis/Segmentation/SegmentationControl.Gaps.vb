@@ -49,5 +49,12 @@ Namespace BIAnalysis.Segmentation
             Me.SAContainerControl.Invalidate(MyNode.Bounds, True)
         End Sub
 
+        ' A segmentation has been run: the data holds its segmentation.
+        Public ReadOnly Property IsSegmented() As Boolean
+            Get
+                Return Me.SAData IsNot Nothing AndAlso Me.SAData.Segmentation IsNot Nothing
+            End Get
+        End Property
+
     End Class
 End Namespace

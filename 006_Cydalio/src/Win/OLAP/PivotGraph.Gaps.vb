@@ -105,5 +105,16 @@ Namespace Win.OLAP
             End Get
         End Property
 
+        ' The smart panel holding the graph (the nearest one among its parents), Nothing when none.
+        Public ReadOnly Property Panel() As Cydalio.Win.Controls.SmartPanel
+            Get
+                Dim MyParent As Control = Me.Parent
+                While MyParent IsNot Nothing AndAlso Not TypeOf MyParent Is Cydalio.Win.Controls.SmartPanel
+                    MyParent = MyParent.Parent
+                End While
+                Return CType(MyParent, Cydalio.Win.Controls.SmartPanel)
+            End Get
+        End Property
+
     End Class
 End Namespace

@@ -112,5 +112,24 @@ Namespace Win.OLAP
             End Get
         End Property
 
+        ' The smart panel holding the table (the nearest one among its parents), Nothing when none.
+        Public ReadOnly Property Panel() As Cydalio.Win.Controls.SmartPanel
+            Get
+                Dim MyParent As Control = Me.Parent
+                While MyParent IsNot Nothing AndAlso Not TypeOf MyParent Is Cydalio.Win.Controls.SmartPanel
+                    MyParent = MyParent.Parent
+                End While
+                Return CType(MyParent, Cydalio.Win.Controls.SmartPanel)
+            End Get
+        End Property
+
+        ' A data cell of the grid is selected: the cursor stands below the fixed rows and right of
+        ' the fixed columns.
+        Public ReadOnly Property IsCellSelected() As Boolean
+            Get
+                Return Me.Row >= Me.Rows.Fixed AndAlso Me.Row < Me.Rows.Count AndAlso Me.Col >= Me.Cols.Fixed AndAlso Me.Col < Me.Cols.Count
+            End Get
+        End Property
+
     End Class
 End Namespace
