@@ -79,7 +79,7 @@ Partial Public Class PowerPanels
 
         PivotTable = Me.PivotTable
         If PivotTable Is Nothing Then Exit Sub
-        If PivotTable.PivotTablePanel Is Nothing Then Exit Sub
+        If PivotTable.Panel Is Nothing Then Exit Sub
         If PivotTable.QueryUsageMode <> Solutions.QueryUsageMode.Standard Then Exit Sub
 
         PowerMDXDesigner = New PowerMDXDesigner(Me, PivotTable.QueryDataSource)
