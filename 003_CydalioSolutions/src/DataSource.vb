@@ -55,6 +55,8 @@ Partial Public Class DataSource
     mvarDatabaseName = MyDatabaseName
     mvarCubeName = MyCubeName
     mvarConnectionString = MyConnectionString
+    ' A source given no connection string is reached by its server and database.
+    If String.IsNullOrEmpty(mvarConnectionString) Then mvarConnectionString = "Data Source=" & MyServerName & ";Initial Catalog=" & MyDatabaseName
     mvarType = DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER
   End Sub
 
@@ -76,6 +78,7 @@ Partial Public Class DataSource
     mvarDatabaseName = MyDatabaseName
     mvarCubeName = MyCubeName
     mvarType = MyType
+    mvarConnectionString = "Data Source=" & MyServerName & ";Initial Catalog=" & MyDatabaseName
   End Sub
 #End Region
 

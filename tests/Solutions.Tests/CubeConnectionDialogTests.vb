@@ -6,7 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' The cube connection dialog under Xvfb: connecting to the server its input panel names lists the
 ''' server's databases and the first database's cubes by name; a cube picked there names the data
-''' source, and OK (on the ribbon status bar) is enabled once the database and cube are given.
+''' source, and OK (on the ribbon status bar), enabled once the database and cube are given, registers
+''' the new data source with the solution.
 ''' </summary>
 Public Class CubeConnectionDialogTests
 
@@ -33,6 +34,11 @@ Public Class CubeConnectionDialogTests
                 MyItem("txtDatabaseName").Text = "Sales Sample"
                 MyItem("txtCubeName").Text = "Sales"
                 Assert.True(MyOK.Enabled)
+
+                ' OK registers the new data source with the solution's client.
+                CType(MyOK, C1.Win.C1Ribbon.RibbonButton).PerformClick()
+                Assert.True(MyDialog.DialogOk)
+                Assert.Contains(MyDialog.DataSource, MyClient.DataSources.Cast(Of DataSource)())
             End Using
         Finally
             IO.Directory.Delete(MyDirectory, True)
