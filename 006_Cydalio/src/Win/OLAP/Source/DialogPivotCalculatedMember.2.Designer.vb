@@ -275,7 +275,7 @@ Partial Class DialogPivotCalculatedMember
         'TabCubeObjects
         '
         Me.TabCubeObjects.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
-        Me.TabCubeObjects.BoldSelectedPage = True
+        Me.TabCubeObjects.BoldSelected = True
         Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
         Me.TabCubeObjects.ControlBottomOffset = 0
         Me.TabCubeObjects.ControlLeftOffset = 0
@@ -300,8 +300,8 @@ Partial Class DialogPivotCalculatedMember
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.PositionTop = False
         Me.TabCubeObjects.RoundedTabs = True
-        Me.TabCubeObjects.SelectedIndex = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageDimensions
+        Me.TabCubeObjects.SelectedPageIndex = 0
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
         Me.TabCubeObjects.ShrinkPagesToFit = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 497)
         Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Gradient
@@ -310,7 +310,7 @@ Partial Class DialogPivotCalculatedMember
         Me.TabCubeObjects.TabBorderColor = System.Drawing.Color.Gray
         Me.TabCubeObjects.TabIndex = 0
         Me.TabCubeObjects.TabLook = Cydalio.Win.Controls.TabLookEnum.Office2007
-        Me.TabCubeObjects.TextAlign = System.Drawing.StringAlignment.Near
+        Me.TabCubeObjects.TextAlignment = System.Drawing.StringAlignment.Near
         Me.TabCubeObjects.TextColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.TabCubeObjects.TextInactiveColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         '

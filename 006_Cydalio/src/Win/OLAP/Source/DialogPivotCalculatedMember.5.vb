@@ -44,11 +44,11 @@ Partial Public Class DialogPivotCalculatedMember
             ' PivotTable, or a deeper subclass, falls through to Case Else.
             Case mvarCaller.GetType.BaseType Is GetType(PivotTable)
                 Pivot = CType(mvarCaller, PivotTable)
-                If Pivot.Parser Is Nothing Then
+                If Pivot.ParserBuilder Is Nothing Then
                     IsValidName = False
                     Exit Function
                 End If
-                Expression = CType(Pivot.Parser.GetObjects(ParserObjectEnum.CalculatedMember), ParserObjects)
+                Expression = CType(Pivot.ParserBuilder.ParserObjects(ParserObjectEnum.CalculatedMember), ParserObjects)
                 ' With no calculated members in the parser, any name is accepted, including an
                 ' empty one.
                 If Expression Is Nothing Then
@@ -66,16 +66,16 @@ Partial Public Class DialogPivotCalculatedMember
                     For Each ParserObject In Expression
                         ' GetType Is matches the exact runtime type only, so items of a
                         ' CalculatedMember subclass are not checked.
-                        If Not ParserObject.Item Is Nothing AndAlso ParserObject.Item.GetType Is GetType(CalculatedMember) Then
-                            If CType(ParserObject.Item, CalculatedMember).UniqueName = mvarCalculatedMember.UniqueName Then
+                        If Not ParserObject.ServerObject Is Nothing AndAlso ParserObject.ServerObject.GetType Is GetType(CalculatedMember) Then
+                            If CType(ParserObject.ServerObject, CalculatedMember).UniqueName = mvarCalculatedMember.UniqueName Then
                                 If sMemberName = mvarCalculatedMember.Name Then
                                     IsValidName = True
                                     Exit Function
                                 Else
-                                    iError.Add(CType(ParserObject.Item, CalculatedMember).Name)
+                                    iError.Add(CType(ParserObject.ServerObject, CalculatedMember).Name)
                                 End If
                             Else
-                                iError.Add(CType(ParserObject.Item, CalculatedMember).Name)
+                                iError.Add(CType(ParserObject.ServerObject, CalculatedMember).Name)
                             End If
                         End If
                     Next
@@ -92,8 +92,8 @@ Partial Public Class DialogPivotCalculatedMember
                     IsValidName = True
                 Else
                     For Each Item In Expression
-                        If Not Item.Item Is Nothing AndAlso Item.Item.GetType Is GetType(CalculatedMember) Then
-                            If CType(Item.Item, CalculatedMember).Name = sMemberName Then
+                        If Not Item.ServerObject Is Nothing AndAlso Item.ServerObject.GetType Is GetType(CalculatedMember) Then
+                            If CType(Item.ServerObject, CalculatedMember).Name = sMemberName Then
                                 IsValidName = False
                                 Exit Function
                             End If
@@ -107,7 +107,7 @@ Partial Public Class DialogPivotCalculatedMember
                     IsValidName = False
                     Exit Function
                 End If
-                If mvarHierarchy.IsMeasures Then
+                If mvarHierarchy.IsMeasureHierarchy Then
                     CubeObject = CType(mvarCaller, CubeObjectsSource).Cube
                     If CubeObject Is Nothing Then
                         IsValidName = False
@@ -122,8 +122,8 @@ Partial Public Class DialogPivotCalculatedMember
                 Else
                     ' Members(True) only decides whether there is anything to check. The names
                     ' compared come from Members(False), ignoring case.
-                    If mvarHierarchy.Members(True).Count > 0 Then
-                        For Each Member In mvarHierarchy.Members(False)
+                    If mvarHierarchy.CalculatedMembers(True).Count > 0 Then
+                        For Each Member In mvarHierarchy.CalculatedMembers(False)
                             If UCase(Member.Name) = UCase(sMemberName) Then
                                 IsValidName = False
                                 Exit Function
@@ -138,7 +138,7 @@ Partial Public Class DialogPivotCalculatedMember
                     IsValidName = False
                     Exit Function
                 End If
-                If mvarHierarchy.IsMeasures Then
+                If mvarHierarchy.IsMeasureHierarchy Then
                     Object1 = mvarHierarchy.Cube
                     If Object1 Is Nothing Then
                         IsValidName = False
@@ -148,8 +148,8 @@ Partial Public Class DialogPivotCalculatedMember
                     Measure1 = CType(Object1.Measures.Item(FullName), Measure)
                     IsValidName = Measure1 Is Nothing
                 Else
-                    If mvarHierarchy.Members(True).Count > 0 Then
-                        For Each Member1 In mvarHierarchy.Members(False)
+                    If mvarHierarchy.CalculatedMembers(True).Count > 0 Then
+                        For Each Member1 In mvarHierarchy.CalculatedMembers(False)
                             If UCase(Member1.Name) = UCase(sMemberName) Then
                                 IsValidName = False
                                 Exit Function
@@ -176,7 +176,7 @@ Partial Public Class DialogPivotCalculatedMember
 
         sMemberName = Me.TextBoxMemberName.Text
 
-        If mvarHierarchy.IsMeasures Then
+        If mvarHierarchy.IsMeasureHierarchy Then
             Object1 = mvarHierarchy.Cube
             If Object1 Is Nothing Then
                 IsObjectinLocalRepository = False
@@ -189,8 +189,8 @@ Partial Public Class DialogPivotCalculatedMember
         End If
 
         ' Returns True on the first member whose name matches, ignoring case.
-        If mvarHierarchy.Members(True).Count > 0 Then
-            For Each CalculatedMember1 In mvarHierarchy.Members(False)
+        If mvarHierarchy.CalculatedMembers(True).Count > 0 Then
+            For Each CalculatedMember1 In mvarHierarchy.CalculatedMembers(False)
                 If UCase(CalculatedMember1.Name) = UCase(sMemberName) Then
                     IsObjectinLocalRepository = True
                     Exit Function
@@ -229,18 +229,18 @@ Partial Public Class DialogPivotCalculatedMember
 
         DialogSelectMemberFilters = New DialogSelectFilterMembers(mvarHierarchy, Me.ColorSchema, False)
         Try
-            DialogSelectMemberFilters.SetImageList(ImageList16)
+            DialogSelectMemberFilters.ImageList16 = ImageList16
             ' Only one member can be picked, because the result is a single parent member.
-            DialogSelectMemberFilters.SelectMultipleMembers = False
-            DialogSelectMemberFilters.SelectFilterMember(Me)
+            DialogSelectMemberFilters.MultiSelect = False
+            DialogSelectMemberFilters.Initialize(False) : DialogSelectMemberFilters.ShowDialog(Me)
 
             ' The parent is changed only when the user accepts with a member selected. Cancelling
             ' keeps the previous Text and Tag.
-            flag = DialogSelectMemberFilters.Accepted AndAlso Not DialogSelectMemberFilters.SelectedMember Is Nothing
+            flag = DialogSelectMemberFilters.DialogOk AndAlso Not DialogSelectMemberFilters.Member Is Nothing
             If flag Then
-                Me.TextBoxParentMember.Text = DialogSelectMemberFilters.SelectedMember.UniqueName
+                Me.TextBoxParentMember.Text = DialogSelectMemberFilters.Member.UniqueName
                 ' Text shows the unique name, while Tag keeps the member object itself.
-                Me.TextBoxParentMember.Tag = DialogSelectMemberFilters.SelectedMember
+                Me.TextBoxParentMember.Tag = DialogSelectMemberFilters.Member
             End If
 
             DialogSelectMemberFilters.Close()

@@ -27,21 +27,21 @@ Partial Public Class DialogPivotCalculatedMember
         Dim blnState As Boolean
 
         ' Only null or empty text is rejected, so a formula of only spaces passes this check.
-        blnCheck = String.IsNullOrEmpty(Me.editFormula.Document.Text)
+        blnCheck = String.IsNullOrEmpty(Me.MdxEditor.MdxCommand)
         If blnCheck Then
             MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, _
                 MessageBoxIcon.Warning)
             Return
         End If
 
-        blnCheck = String.IsNullOrEmpty(Me.textEditName.Text)
+        blnCheck = String.IsNullOrEmpty(Me.TextBoxMemberName.Text)
         If blnCheck Then
             MessageBox.Show("Enter a valid name for the calculated member.", "PowerPanels", MessageBoxButtons.OK, _
                 MessageBoxIcon.Warning)
             Return
         End If
 
-        blnCheck = Not Me.IsUniqueName()
+        blnCheck = Not Me.IsValidName()
         If blnCheck Then
             MessageBox.Show("Calculated member by this name already exists.", "PowerPanels", MessageBoxButtons.OK, _
                 MessageBoxIcon.Warning)
@@ -52,9 +52,9 @@ Partial Public Class DialogPivotCalculatedMember
         ' none was given.
         blnCheck = (mvarParentMember Is Nothing)
         If blnCheck Then
-            blnState = (Not Me.comboParent.SelectedItem Is Nothing)
+            blnState = (Not Me.TextBoxParentMember.Tag Is Nothing)
             If blnState Then
-                mvarParentMember = Me.comboParent.SelectedItem
+                mvarParentMember = Me.TextBoxParentMember.Tag
             End If
         End If
 
@@ -90,12 +90,12 @@ Partial Public Class DialogPivotCalculatedMember
         ' when nothing above produced a member.
         blnCheck = (mvarCalculatedMember Is Nothing)
         If blnCheck Then
-            blnState = mvarHierarchy.IsMeasures
+            blnState = mvarHierarchy.IsMeasureHierarchy
             If blnState Then
-                blnCheck = (Not Me.comboParent.SelectedItem Is Nothing) AndAlso _
-                    (Me.comboParent.SelectedItem.GetType Is GetType(Level))
+                blnCheck = (Not Me.TextBoxParentMember.Tag Is Nothing) AndAlso _
+                    (Me.TextBoxParentMember.Tag.GetType Is GetType(Level))
                 If blnCheck Then
-                    mvarCalculatedMember = New CalculatedMember(CType(Me.comboParent.SelectedItem, Level))
+                    mvarCalculatedMember = New CalculatedMember(CType(Me.TextBoxParentMember.Tag, Level))
                 End If
             End If
         End If
@@ -105,8 +105,8 @@ Partial Public Class DialogPivotCalculatedMember
         ' stays unchanged.
         If blnCheck Then Return
 
-        mvarCalculatedMember.Expression = Me.editFormula.Document.Text
-        mvarCalculatedMember.Name = Me.textEditName.Text
+        mvarCalculatedMember.Expression = Me.MdxEditor.MdxCommand
+        mvarCalculatedMember.Name = Me.TextBoxMemberName.Text
         ' The unique name is the hierarchy's unique name plus the bracketed member name, e.g.
         ' "[Measures]" and "Profit" give "[Measures].[Profit]".
         mvarCalculatedMember.UniqueName = mvarHierarchy.UniqueName & ".[" & mvarCalculatedMember.Name & "]"
@@ -114,131 +114,28 @@ Partial Public Class DialogPivotCalculatedMember
         ' An exception while setting format, solve order or visibility does not stop the dialog
         ' from closing with OK.
         Try
-            blnCheck = Not String.IsNullOrEmpty(Me.textEditFormatString.Text)
+            blnCheck = Not String.IsNullOrEmpty(Me.cboFormatString.Text)
             If blnCheck Then
-                mvarCalculatedMember.FormatString = Me.textEditFormatString.Text
+                mvarCalculatedMember.FormatString = Me.cboFormatString.Text
             Else
                 mvarCalculatedMember.FormatString = String.Empty
             End If
 
             ' A solve order of zero is stored as an empty string, not "0". CInt rounds the decimal
             ' value, e.g. 3 becomes "3".
-            blnCheck = (Me.numericSolveOrder.Value > 0)
+            blnCheck = (Me.NUDSolveOrder.Value > 0)
             If blnCheck Then
-                mvarCalculatedMember.SolveOrder = CInt(Me.numericSolveOrder.Value).ToString()
+                mvarCalculatedMember.SolveOrder = CInt(Me.NUDSolveOrder.Value).ToString()
             Else
                 mvarCalculatedMember.SolveOrder = String.Empty
             End If
 
-            mvarCalculatedMember.Visible = Me.checkEditVisible.Checked
+            mvarCalculatedMember.Visible = Me.ChkVisible.Checked
         Catch ex As Exception
         End Try
 
         mvarDialogOk = True
         Me.Close()
-    End Sub
-
-    Private Sub MenuFileGenerate_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim strText As String
-        Dim bin As ParserObjects = Nothing
-        Dim strDefinition As String
-        Dim intCount As Integer
-        Dim blnCheck As Boolean
-
-        blnCheck = (mvarHierarchy Is Nothing)
-        If blnCheck Then Return
-
-        blnCheck = (mvarHierarchy.Levels Is Nothing)
-        If blnCheck Then Return
-
-        blnCheck = (mvarHierarchy.Levels.Count <= 0)
-        If blnCheck Then Return
-
-        bin = New ParserObjects()
-        strText = String.Empty
-        ' The formula is cleared before the filter dialog opens, so cancelling it leaves the
-        ' formula empty.
-        Me.editFormula.ActiveView.Document.Text = strText
-
-        Using obj As New DialogSelectFilterMembers(mvarHierarchy, Me.SuperTooltip, True)
-            With obj
-                .LoadImageList(Me.ImageList16)
-                .Connection = True
-                .ShowDialog(Me)
-                blnCheck = .DialogOk
-                If blnCheck Then
-                    bin = CType(.ParserObjects, ParserObjects)
-                    strText = .GetDefinition
-                End If
-            End With
-        End Using
-
-        blnCheck = (Not bin Is Nothing) AndAlso (bin.Count > 0) AndAlso (Not String.IsNullOrEmpty(strText))
-        If blnCheck Then
-            strText = Trim(strText)
-            intCount = bin.Count
-
-            ' A single filter member goes into the formula as is. Two or more are wrapped in
-            ' Aggregate({ ... }).
-            blnCheck = (intCount = 1)
-            If blnCheck Then
-                Me.editFormula.ActiveView.Document.Text = strText
-            Else
-                blnCheck = (intCount > 1)
-                If blnCheck Then
-                    strDefinition = String.Empty
-                    strDefinition &= "Aggregate" & vbCrLf
-                    strDefinition &= "(" & vbCrLf
-                    strDefinition &= "{" & vbCrLf
-                    strDefinition &= strText & vbCrLf
-                    strDefinition &= "}" & vbCrLf
-                    strDefinition &= ")" & vbCrLf
-                    Me.editFormula.ActiveView.Document.Text = strDefinition
-                End If
-            End If
-        End If
-    End Sub
-
-    Private Sub MenuFileSave_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim measureGroup As MeasureGroup = Nothing
-        Dim measure As Measure
-        Dim blnState As Boolean
-
-        blnState = (mvarHierarchy Is Nothing)
-        If blnState Then Return
-
-        blnState = (Not Me.PivotCalculatedMember)
-        If blnState Then Return
-
-        blnState = mvarHierarchy.IsMeasures
-        If blnState Then
-            measureGroup = Nothing
-
-            ' The measure group dialog opens on the first level of the measures hierarchy. The
-            ' cast requires Levels to be a List(Of Level).
-            Using ofrm As New DialogSelectMeasureGroups(CType(mvarHierarchy.Levels, List(Of Level))(0), Me.ImageList16, Me.SuperTooltip)
-                With ofrm
-                    .ShowDialog(Me)
-                    blnState = .DialogOk
-                    If blnState Then
-                        measureGroup = CType(.MeasureGroup, MeasureGroup)
-                    End If
-                End With
-            End Using
-
-            blnState = (Not measureGroup Is Nothing)
-            If blnState Then
-                measure = CType(mvarCalculatedMember.CreateMeasure(measureGroup), Measure)
-                ' If CreateMeasure returns Nothing, nothing is added to the group.
-                blnState = (measure Is Nothing)
-                If blnState Then Return
-                measureGroup.Add(measure)
-            End If
-        Else
-            ' In any other hierarchy, the member is added to the hierarchy itself, not to a
-            ' measure group.
-            mvarHierarchy.AddCalculatedMember(mvarCalculatedMember)
-        End If
     End Sub
 
 End Class
