@@ -2,8 +2,9 @@ Imports Cydalio.Common.Constants
 
 ''' <summary>
 ''' Appearance settings that the dialogs' designers set on the tab control (006's
-''' DialogPivotCalculatedMember). The control keeps them as stored values; its painting uses its
-''' own colours and look (TabLook, SuperHeaderType, CPColorSchema).
+''' DialogPivotCalculatedMember, FormNamedSet). ShowTabs shows or hides the tab strip (HideTabs); the
+''' control keeps the others as stored values, its painting using its own colours and look (TabLook,
+''' SuperHeaderType, CPColorSchema).
 ''' </summary>
 Partial Public Class CPTabControl
 
@@ -17,5 +18,26 @@ Partial Public Class CPTabControl
     Public Property RoundedTabs As Boolean
     Public Property TabBackColor As Color
     Public Property TabBorderColor As Color
+    Public Property BorderVisible As Boolean
+    Public Property ContentPaddingBottom As Integer
+    Public Property ContentPaddingLeft As Integer
+    Public Property ContentPaddingRight As Integer
+    Public Property ContentPaddingTop As Integer
+    Public Property DrawFocus As Boolean
+    Public Property FlatBorders As Boolean
+    Public Property HeaderBorderColor As Color
+    Public Property HotTrackColor As Color
+    Public Property HotTracking As Boolean
+    Public Property OwnerDraw As Boolean
+    Public Property TextSelectedColor As Color
+
+    Public Property ShowTabs As Boolean
+        Get
+            Return Not HideTabs
+        End Get
+        Set(ByVal Value As Boolean)
+            HideTabs = Not Value
+        End Set
+    End Property
 
 End Class

@@ -1,5 +1,6 @@
 ''' <summary>
-''' Settings that the dialogs' designers set on a tab page (006's DialogPivotCalculatedMember),
+''' Settings that the dialogs' designers set on a tab page (006's DialogPivotCalculatedMember,
+''' FormNamedSet),
 ''' kept as stored values: the tab control lays out and paints the header itself.
 ''' </summary>
 Partial Public Class CPTabPage
@@ -7,5 +8,8 @@ Partial Public Class CPTabPage
     Public Property ButtonColor As Color
     Public Property HeaderRectangle As Rectangle
     Public Property Icon As Icon
+    Public Property HeaderImage As Image
+    Public Property LargeImage As Image
+    Public Property SuperToolTip As Object
 
 End Class
