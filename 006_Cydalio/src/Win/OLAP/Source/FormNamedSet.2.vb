@@ -6,59 +6,6 @@ Partial Public Class FormNamedSet
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IColorSchema, ISuperToolTip
 
-#Region "Grid Sources"
-    ''' <summary>
-    ''' Get a measure Source
-    ''' </summary>
-    ''' <value>A <see cref="CubeObjectsSource" /> listing the cube's measures</value>
-    ''' <returns></returns>
-    ''' <remarks></remarks>
-    Public ReadOnly Property MeasureSource() As CubeObjectsSource
-        Get
-            ' Built once on first access. Later reads return the same instance, so changes to
-            ' ColorSchema, Cube or ImageList16 made afterwards are not applied here.
-            If mvarMeasureSource Is Nothing Then
-                mvarMeasureSource = New CubeObjectsSource
-                mvarMeasureSource.Dock = DockStyle.Fill
-                mvarMeasureSource.DisplayMode = DimensionDisplayMode.Measures
-                mvarMeasureSource.ImageList = ImageList16
-                mvarMeasureSource.DimensionArea = DimensionAreaEnum.OlapEditor
-                mvarMeasureSource.ColorSchema = ColorSchema
-                mvarMeasureSource.Cube = Cube
-                mvarMeasureSource.SuperTooltip = C1SuperTooltip1
-                mvarMeasureSource.LoadObjects()
-            End If
-            Return mvarMeasureSource
-        End Get
-    End Property
-    Public ReadOnly Property NamedSetSource() As CubeObjectsSource
-        Get
-            If mvarNamedSetSource Is Nothing Then
-                mvarNamedSetSource = New CubeObjectsSource
-                mvarNamedSetSource.Dock = DockStyle.Fill
-                mvarNamedSetSource.DisplayMode = DimensionDisplayMode.NamedSets
-                mvarNamedSetSource.ImageList = ImageList16
-                mvarNamedSetSource.DimensionArea = DimensionAreaEnum.OlapEditor
-                mvarNamedSetSource.ColorSchema = ColorSchema
-                mvarNamedSetSource.Cube = Cube
-                mvarNamedSetSource.SuperTooltip = C1SuperTooltip1
-                mvarNamedSetSource.LoadObjects()
-            End If
-            Return mvarNamedSetSource
-        End Get
-    End Property
-
-    Public ReadOnly Property PivotFunctionSource() As PivotFunctionSource
-        Get
-            If mvarPivotFunctionSource Is Nothing Then
-                mvarPivotFunctionSource = New PivotFunctionSource(ImageList16, Cube)
-                mvarPivotFunctionSource.ColorSchema = ColorSchema
-                mvarPivotFunctionSource.LoadObjects()
-            End If
-            Return mvarPivotFunctionSource
-        End Get
-    End Property
-#End Region
     Public ReadOnly Property NamedSet() As Cydalio.Connectors.Olap.NamedSet
         Get
             Return mvarNamedSet
@@ -100,20 +47,20 @@ Partial Public Class FormNamedSet
         Set(ByVal value As Cydalio.Connectors.Olap.Hierarchies)
             mvarHiearchies = value
 
-            ' Nothing or an empty collection is still stored, but InputHierarchies keeps its
+            ' Nothing or an empty collection is still stored, but TextBoxParentMember keeps its
             ' previous text and Tag.
             If mvarHiearchies IsNot Nothing AndAlso mvarHiearchies.Count > 0 Then
-                InputHierarchies.Text = ""
+                TextBoxParentMember.Text = ""
                 For Each hierarchy As Cydalio.Connectors.Olap.Hierarchy In mvarHiearchies
                     ' The separator goes only between names. For example, hierarchies "A" and "B"
                     ' give "A|B".
-                    If Not String.IsNullOrEmpty(InputHierarchies.Text) Then
-                        InputHierarchies.Text &= "|" 'add OR
+                    If Not String.IsNullOrEmpty(TextBoxParentMember.Text) Then
+                        TextBoxParentMember.Text &= "|" 'add OR
                     End If
-                    InputHierarchies.Text &= hierarchy.Name
+                    TextBoxParentMember.Text &= hierarchy.Name
                 Next
                 ' The Tag keeps the collection itself alongside the joined names shown as text.
-                InputHierarchies.Tag = mvarHiearchies
+                TextBoxParentMember.Tag = mvarHiearchies
             End If
         End Set
     End Property

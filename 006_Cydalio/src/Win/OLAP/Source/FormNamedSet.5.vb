@@ -11,40 +11,6 @@ Namespace Win.OLAP.Source
         Implements ISuperToolTip
 
 
-        ''' <summary>
-        ''' Select Case True runs only the first case whose exact runtime type matches, so
-        ''' subclasses of these types match no case. A Dimension matches its own case but leaves the
-        ''' text empty, so nothing is appended for it.
-        ''' </summary>
-        Private Sub DropItemOnEditor(ByRef MyData As Object)
-
-            Dim MyString As String
-
-            If MyData Is Nothing Then
-                Return
-            End If
-
-            MyString = String.Empty
-
-            Select Case True
-                Case MyData.GetType Is GetType(Dimension)
-                Case MyData.GetType Is GetType(Hierarchy)
-                    MyString = CType(MyData, Hierarchy).Name
-                Case MyData.GetType Is GetType(Level)
-                    MyString = CType(MyData, Level).Name
-                Case MyData.GetType Is GetType(Member)
-                    MyString = CType(MyData, Member).Name
-                Case MyData.GetType Is GetType(Measure)
-                    MyString = CType(MyData, Measure).Name
-            End Select
-
-            ' Only a non-empty name reaches the editor; unmatched types are ignored.
-            If Not String.IsNullOrEmpty(MyString) Then
-                AppendItem(MyString)
-            End If
-
-        End Sub
-
         Private Sub UpdateButtonStatus()
 
         End Sub
@@ -62,13 +28,13 @@ Namespace Win.OLAP.Source
                 Return False
             End If
 
-            MyNamedSetString = dropName.Text
+            MyNamedSetString = TextBoxMemberName.Text
 
             If Hierarchies Is Nothing Then
                 Return False
             End If
 
-            MySets = Hierarchies.NamedSets(True)
+            MySets = mvarCube.NamedSets(True)
 
             If Not MySets Is Nothing AndAlso MySets.Count > 0 Then
                 For Each MyNamedSet As NamedSet In MySets
@@ -129,28 +95,28 @@ Namespace Win.OLAP.Source
                 Select Case MyValue
                     Case ColorSchemaEnum.Blue
                         MyBase.VisualStyle = VisualStyle.Office2010Blue
-                        panelMain.BackColor = Color.LightSteelBlue
+                        C1InputPanel1.BackColor = Color.LightSteelBlue
                     Case ColorSchemaEnum.Grey
                         MyBase.VisualStyle = VisualStyle.Office2010Black
-                        panelMain.BackColor = Color.DarkGray
+                        C1InputPanel1.BackColor = Color.DarkGray
                     Case ColorSchemaEnum.Silver
                         MyBase.VisualStyle = VisualStyle.Office2010Silver
-                        panelMain.BackColor = Color.WhiteSmoke
+                        C1InputPanel1.BackColor = Color.WhiteSmoke
                     Case ColorSchemaEnum.Blue2007
                         MyBase.VisualStyle = VisualStyle.Office2007Blue
-                        panelMain.BackColor = Color.AliceBlue
+                        C1InputPanel1.BackColor = Color.AliceBlue
                     Case ColorSchemaEnum.Grey2007
                         MyBase.VisualStyle = VisualStyle.Office2007Black
-                        panelMain.BackColor = Color.DimGray
+                        C1InputPanel1.BackColor = Color.DimGray
                     Case ColorSchemaEnum.Silver2007
                         MyBase.VisualStyle = VisualStyle.Office2007Silver
-                        panelMain.BackColor = Color.Gainsboro
+                        C1InputPanel1.BackColor = Color.Gainsboro
                 End Select
 
             End Set
         End Property
 
-        Private Sub OnButtonCancelClick(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnButtonCancelClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonCancel.Click
 
             ' Cleared before Close so the caller sees the dialog as cancelled.
             mvarDialogOk = False
@@ -166,28 +132,28 @@ Namespace Win.OLAP.Source
         ''' The checks run in order and the first failure shows its message and keeps the dialog
         ''' open. The named set is changed only after every check passes.
         ''' </summary>
-        Private Sub OnButtonOkClick(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub OnButtonOkClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
 
             Dim MyString As String
             Dim myHierarchies As Hierarchies
 
-            If String.IsNullOrEmpty(dropString.Text.Trim) Then
-                ShowMessageBox("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If String.IsNullOrEmpty(SetExpression.Trim) Then
+                MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
-            If String.IsNullOrEmpty(dropName.Text.Trim) Then
-                ShowMessageBox("Enter a valid name for the named set.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If String.IsNullOrEmpty(TextBoxMemberName.Text.Trim) Then
+                MessageBox.Show("Enter a valid name for the named set.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
-            If String.IsNullOrEmpty(dropGroup.Text.Trim) Then
-                ShowMessageBox("Select the group to which this named set will be added.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If String.IsNullOrEmpty(TextGroup.Text.Trim) Then
+                MessageBox.Show("Select the group to which this named set will be added.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
             If Not IsValidName() Then
-                ShowMessageBox("Named Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("Named Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
@@ -195,8 +161,8 @@ Namespace Win.OLAP.Source
 
             ' Joins the dependent hierarchy names with commas, e.g. hierarchies A and B give
             ' "A,B". An empty or missing list gives an empty string.
-            If Not lstBoxDependentHierachies.Tag Is Nothing Then
-                myHierarchies = TryCast(lstBoxDependentHierachies.Tag, Hierarchies)
+            If Not TextBoxParentMember.Tag Is Nothing Then
+                myHierarchies = TryCast(TextBoxParentMember.Tag, Hierarchies)
                 If Not myHierarchies Is Nothing AndAlso myHierarchies.Count > 0 Then
                     For Each h As Hierarchy In myHierarchies
                         If Not String.IsNullOrEmpty(MyString) Then
@@ -207,13 +173,13 @@ Namespace Win.OLAP.Source
                 End If
             End If
 
-            If String.IsNullOrEmpty(lstBoxDependentHierachies.Text.Trim) Then
-                ShowMessageBox("Select the hierarchy(s) on which this named set depends.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If String.IsNullOrEmpty(TextBoxParentMember.Text.Trim) Then
+                MessageBox.Show("Select the hierarchy(s) on which this named set depends.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
             If mvarNamedSetGroup Is Nothing Then
-                ShowMessageBox("Select the group to which this named set will be added.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("Select the group to which this named set will be added.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
 
@@ -223,13 +189,13 @@ Namespace Win.OLAP.Source
                 mvarNamedSet = New NamedSet(mvarNamedSetGroup)
             End If
 
-            mvarNamedSet.SetFormula(dropString.Text.Trim)
-            mvarNamedSet.DependentHierarchies = MyString
-            mvarNamedSet.Name = dropName.Text
-            mvarNamedSet.Caption = dropName.Text
+            mvarNamedSet.SetExpression = SetExpression.Trim
+            mvarNamedSet.SetDimensions = MyString
+            mvarNamedSet.Name = TextBoxMemberName.Text
+            mvarNamedSet.Caption = TextBoxMemberName.Text
             ' The unique name wraps the untrimmed name in brackets, e.g. "Top10" gives "[Top10]".
             mvarNamedSet.UniqueName = "[" & mvarNamedSet.Name & "]"
-            mvarNamedSet.Scope = NamedSetScopeType.MDX
+            mvarNamedSet.SetScope = NamedSetScopeType.Session
 
             ' The result flag is set before Close so the caller reads it once the dialog has
             ' closed.
@@ -247,22 +213,22 @@ Namespace Win.OLAP.Source
             Dim MaySetProgressBar As Boolean
             Dim MaySetPanelText As Boolean
 
-            label_Status.Text = MyText
+            SBPanelStatus.Text = MyText
             MaySetProgressBar = MySetProgressBar
 
             If Not MaySetProgressBar Then
-                progress_Status.Value = 0
+                SBProgressBar.Value = 0
             Else
-                MaySetPanelText = label_Status.Text = ""
+                MaySetPanelText = SBPanelStatus.Text = ""
                 If MaySetPanelText Then
-                    progress_Status.Value = 0
+                    SBProgressBar.Value = 0
                 Else
-                    progress_Status.Value = 50
+                    SBProgressBar.Value = 50
                 End If
             End If
 
             ' Refresh repaints the status bar at once instead of waiting for the next paint.
-            statusBar.Refresh()
+            CVSTatusBar.Refresh()
 
         End Sub
     End Class

@@ -55,7 +55,7 @@ Partial Public Class FormNamedSet
             bOKDisabled = Not ButtonOK.Enabled
             If Not bOKDisabled Then
                 ' The handlers are called with a Nothing sender, so they must not depend on it.
-                ButtonOK_Click(Nothing, System.EventArgs.Empty)
+                OnButtonOkClick(Nothing, System.EventArgs.Empty)
             End If
             Exit Sub
         End If
@@ -63,14 +63,14 @@ Partial Public Class FormNamedSet
         bEscapeKeyPressed = (eKey = Keys.Escape)
 
         If bEscapeKeyPressed Then
-            ButtonCancel_Click(Nothing, System.EventArgs.Empty)
+            OnButtonCancelClick(Nothing, System.EventArgs.Empty)
             Exit Sub
         End If
 
         bF1KeyPresed = (eKey = Keys.F1)
 
         If bF1KeyPresed Then
-            ButtonHelp_Click(Nothing, System.EventArgs.Empty)
+            OnButtonHelpClick(Nothing, System.EventArgs.Empty)
         End If
 
 
@@ -86,10 +86,10 @@ Partial Public Class FormNamedSet
             Dim bHasToolTipProvider As Boolean
 
             ' Tooltip state always comes from the parent provider. Without one, tooltips are off.
-            bHasToolTipProvider = Not (ParentSuperToolTip Is Nothing)
+            bHasToolTipProvider = Not (ISuperToolTip Is Nothing)
 
             If bHasToolTipProvider Then
-                bShowToolTips = ParentSuperToolTip.ShowToolTips
+                bShowToolTips = ISuperToolTip.ShowToolTips
             Else
                 bShowToolTips = False
             End If
@@ -105,10 +105,10 @@ Partial Public Class FormNamedSet
             Dim oSuperTooltip As C1.Win.C1SuperTooltip.C1SuperTooltip
             Dim bHasToolTipProvider As Boolean
 
-            bHasToolTipProvider = Not (ParentSuperToolTip Is Nothing)
+            bHasToolTipProvider = Not (ISuperToolTip Is Nothing)
 
             If bHasToolTipProvider Then
-                oSuperTooltip = ParentSuperToolTip.C1SuperTooltip
+                oSuperTooltip = ISuperToolTip.C1SuperTooltip
             Else
                 oSuperTooltip = Nothing
             End If
@@ -122,7 +122,7 @@ Partial Public Class FormNamedSet
 #Region " Select Hierarchies "
 
     ' ----------------------------------------------------------------------------------------------------------------------------
-    Private Sub ButtonHierarchies_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonHierarchies_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonHierarchies.Click
         ' ----------------------------------------------------------------------------------------------------------------------------
 
         Dim oHierarchies As Cydalio.Connectors.Olap.Hierarchies
@@ -135,14 +135,14 @@ Partial Public Class FormNamedSet
         ' set before this button is used.
         oCube = mvarNamedSetGroup.Cube
 
-        SelectHierarchyDialog = New DialogSelectHierarchy(oCube, Me.SuperToolTip, True)
+        SelectHierarchyDialog = New DialogSelectHierarchy(oCube, Me.ColorSchema, True)
 
         With SelectHierarchyDialog
             Try
-                .ImageList = ImageList16
+                .ImageList16 = ImageList16
                 .InitialiseControlState(Nothing)
                 .ShowDialog(Me)
-                bSelected = .Selected
+                bSelected = .DialogOk
                 If bSelected Then
                     oHierarchies = .Hierarchies
                 End If
@@ -157,7 +157,7 @@ Partial Public Class FormNamedSet
 
         If bSelected Then Exit Sub
 
-        SetHierarchies(oHierarchies)
+        Hierarchies = oHierarchies
 
 
     End Sub
@@ -167,7 +167,7 @@ Partial Public Class FormNamedSet
 #Region " Select Group "
 
     ' ----------------------------------------------------------------------------------------------------------------------------
-    Private Sub ButtonSelectGroup_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonSelectGroup_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelectGroup.Click
         ' ----------------------------------------------------------------------------------------------------------------------------
 
         Dim bCanceled As Boolean
@@ -181,12 +181,12 @@ Partial Public Class FormNamedSet
 
         oNamedSetGroup = Nothing
 
-        SelectNamedSetGroupDialog = New DialogSelectNamedSetGroups(mvarCube, ImageList16, Me.SuperToolTip)
+        SelectNamedSetGroupDialog = New DialogSelectNamedSetGroups(mvarCube, ImageList16, Me.ColorSchema)
 
         With SelectNamedSetGroupDialog
             Try
                 .ShowDialog(Me)
-                bCanceled = .Canceled
+                bCanceled = Not .DialogOk
                 If Not bCanceled Then
                     oNamedSetGroup = .NamedSetGroup
                 End If

@@ -168,8 +168,8 @@ Partial Class FormNamedSet
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.OwnerDraw = False
         Me.TabCubeObjects.RoundedTabs = True
-        Me.TabCubeObjects.SelectedIndex = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageDimensions
+        Me.TabCubeObjects.SelectedPageIndex = 0
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
         Me.TabCubeObjects.ShowTabs = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 463)
         Me.TabCubeObjects.SuperHeaderType = CType(3, Cydalio.Win.Controls.SuperHeaderTypeEnum)
@@ -198,7 +198,7 @@ Partial Class FormNamedSet
         Me.PageDimensions.SuperToolTip = Nothing
         Me.PageDimensions.TabIndex = 0
         Me.PageDimensions.Text = "Dimensions"
-        Me.PageDimensions.ToolTipText = ""
+        Me.PageDimensions.ToolTip = ""
         '
         'PageMeasures
         '
@@ -216,7 +216,7 @@ Partial Class FormNamedSet
         Me.PageMeasures.SuperToolTip = Nothing
         Me.PageMeasures.TabIndex = 1
         Me.PageMeasures.Text = "Measures"
-        Me.PageMeasures.ToolTipText = ""
+        Me.PageMeasures.ToolTip = ""
         '
         'PageSets
         '
@@ -234,7 +234,7 @@ Partial Class FormNamedSet
         Me.PageSets.SuperToolTip = Nothing
         Me.PageSets.TabIndex = 2
         Me.PageSets.Text = "Sets"
-        Me.PageSets.ToolTipText = ""
+        Me.PageSets.ToolTip = ""
         '
         'PageFunctions
         '
@@ -252,7 +252,7 @@ Partial Class FormNamedSet
         Me.PageFunctions.SuperToolTip = Nothing
         Me.PageFunctions.TabIndex = 3
         Me.PageFunctions.Text = "MDX Functions"
-        Me.PageFunctions.ToolTipText = ""
+        Me.PageFunctions.ToolTip = ""
         '
         'TabMain
         '

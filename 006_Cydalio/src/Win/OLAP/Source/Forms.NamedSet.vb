@@ -25,17 +25,7 @@ Namespace Win.OLAP.Source
             InitializeComponent()
 
             AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
-            Call LoadLanguage()
             mvarHiearchies = Nothing
-            Call ApplySkin()
-            ' A failure while setting these captions is ignored, and the designer text stays in
-            ' place.
-            Try
-                Me.MenuGroup.Text = Captions.MenuGroup
-                Me.RibbonGroupButtons.Text = Captions.Buttons
-                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
-            Catch ex As Exception
-            End Try
 
             mvarCaller = MyCaller
             mvarNamedSet = Nothing
@@ -45,15 +35,15 @@ Namespace Win.OLAP.Source
             ' DialogOk stays False unless the dialog is confirmed, so closing it any other way
             ' reads as a cancel.
             mvarDialogOk = False
-            Me.txtName.Text = ""
+            Me.TextBoxMemberName.Text = ""
             Me.TextGroup.Text = ""
             Me.AllowDrop = True
 
             'Set iColorSchema Items
-            Call ApplyColorSchema(Me, MyColorSchema)
+            Me.ColorSchema = MyColorSchema
 
             mvarISuperToolTip = MyISuperToolTip
-            Me.txtName.Focus()
+            Me.TextBoxMemberName.Focus()
 
             ' Drop events go to the control under the pointer, so the editor's text area needs
             ' AllowDrop itself; the form-level setting does not cover it.
@@ -61,7 +51,7 @@ Namespace Win.OLAP.Source
             AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
             AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
             ' Every constructor opens the dialog on the first docking tab.
-            Me.DockingTab.SelectedIndex = 0
+            Me.TabMain.SelectedIndex = 0
         End Sub
 
         ''' <summary>
@@ -78,38 +68,30 @@ Namespace Win.OLAP.Source
             InitializeComponent()
 
             AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
-            Call LoadLanguage()
             mvarHiearchies = Nothing
-            Call ApplySkin()
-            Try
-                Me.MenuGroup.Text = Captions.MenuGroup
-                Me.RibbonGroupButtons.Text = Captions.Buttons
-                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
-            Catch ex As Exception
-            End Try
 
             mvarCaller = MyCaller
             mvarNamedSet = MyNamedSet
-            mvarCube = CType(mvarNamedSet.MyCube, Cydalio.Connectors.Olap.Cube)
+            mvarCube = CType(mvarNamedSet.Cube, Cydalio.Connectors.Olap.Cube)
             ImageList16 = MyImageList16
             mvarDialogOk = False
-            Me.txtName.Text = mvarNamedSet.Name
+            Me.TextBoxMemberName.Text = mvarNamedSet.Name
             ' The container must be a NamedSetGroup or this cast throws; if it is Nothing, reading
             ' its Name on the next line fails instead.
-            mvarNamedSetGroup = CType(mvarNamedSet.Container, Cydalio.Connectors.Olap.NamedSetGroup)
+            mvarNamedSetGroup = CType(mvarNamedSet.NamedSetGroup, Cydalio.Connectors.Olap.NamedSetGroup)
             Me.TextGroup.Text = mvarNamedSetGroup.Name
             Me.AllowDrop = True
 
             'Set iColorSchema Items
-            Call ApplyColorSchema(Me, myColorSchema)
+            Me.ColorSchema = myColorSchema
 
             mvarISuperToolTip = MyISuperToolTip
-            Me.txtName.Focus()
+            Me.TextBoxMemberName.Focus()
 
             Me.MdxEditor.Editor.TextArea.AllowDrop = True
             AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
             AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
-            Me.DockingTab.SelectedIndex = 0
+            Me.TabMain.SelectedIndex = 0
         End Sub
 
         ''' <summary>
@@ -126,15 +108,7 @@ Namespace Win.OLAP.Source
             InitializeComponent()
 
             AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
-            Call LoadLanguage()
             mvarHiearchies = Nothing
-            Call ApplySkin()
-            Try
-                Me.MenuGroup.Text = Captions.MenuGroup
-                Me.RibbonGroupButtons.Text = Captions.Buttons
-                Me.RibbonGroupCurrentMeasure.Text = Captions.CurrentMeasure
-            Catch ex As Exception
-            End Try
 
             mvarCaller = MyCaller
             mvarNamedSetGroup = MyNamedSetGroup
@@ -145,15 +119,15 @@ Namespace Win.OLAP.Source
             Me.AllowDrop = True
 
             'Set iColorSchema Items
-            Call ApplyColorSchema(Me, myColorSchema)
+            Me.ColorSchema = myColorSchema
 
             mvarISuperToolTip = MyISuperToolTip
-            Me.txtName.Focus()
+            Me.TextBoxMemberName.Focus()
 
             Me.MdxEditor.Editor.TextArea.AllowDrop = True
             AddHandler Me.MdxEditor.Editor.TextArea.DragOver, AddressOf OnMdxEditorDragOver
             AddHandler Me.MdxEditor.Editor.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
-            Me.DockingTab.SelectedIndex = 0
+            Me.TabMain.SelectedIndex = 0
         End Sub
 
         Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
@@ -179,30 +153,5 @@ Namespace Win.OLAP.Source
             End Get
         End Property
 
-        Public ReadOnly Property DimensionSource() As CubeObjectsSource
-            Get
-                ' The tree is built lazily on first access and kept afterwards. It copies Cube and
-                ' NamedSetGroup only at creation, so it must not be read before a constructor has
-                ' set them, and later changes to them do not reach it.
-                If Me.CubeObjectDataTree Is Nothing Then
-                    Me.CubeObjectDataTree = New CubeObjectsSource
-                    Me.CubeObjectDataTree.Dock = DockStyle.Fill
-                    Me.CubeObjectDataTree.DisplayMode = DimensionDisplayMode.Dimensions
-                    Me.CubeObjectDataTree.ImageList = ImageList16
-                    Me.CubeObjectDataTree.DisplayArea = DimensionAreaEnum.OlapEditor
-                    Me.CubeObjectDataTree.Cube = Me.Cube
-                    Me.CubeObjectDataTree.NamedSetGroup = Me.NamedSetGroup
-                    Me.CubeObjectDataTree.ISuperTooltip = Me.ISuperToolTip
-                    ' Refresh comes last so that it runs with the cube, group and display settings
-                    ' already assigned.
-                    Me.CubeObjectDataTree.Refresh()
-                End If
-
-                Return CType(Me.CubeObjectDataTree, CubeObjectsSource)
-            End Get
-
-        End Property
-
-        Friend WithEvents CubeObjectDataTree As CubeObjectsSource
     End Class
 End Namespace
