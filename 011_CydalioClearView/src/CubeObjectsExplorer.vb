@@ -209,11 +209,11 @@ Public Class CubeObjectsExplorer
                 If myDocument Is Nothing Then Exit Sub
                 If Not myDocument.IsMultiPivotTablePresent() Then Exit Sub
                 MySender.PrepareMultiReportFilters()
-            Case CubeObjectsSourceEnum.PopulatingData
+            Case CubeObjectsSourceEnum.Populating
                 Me.StatusBar.SetPanelProgress("Populating data...", True)
-            Case CubeObjectsSourceEnum.PopulateData
+            Case CubeObjectsSourceEnum.Populated
                 Me.StatusBar.SetPanelProgress(My.Resources.PowerPanels.ELEMENT_READY, False)
-            Case CubeObjectsSourceEnum.AddDimensionAsReportFilter
+            Case CubeObjectsSourceEnum.AddToReportFilters
                 If MyData Is Nothing Then Exit Sub
                 Dim myAxisIndex As PivotAxisIndex
                 myAxisIndex = myPivotTable.GetPivotAxisIndex(MyData)

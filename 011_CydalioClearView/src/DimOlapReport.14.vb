@@ -183,7 +183,7 @@ Partial Public Class DimOlapReport
         End Select
     End Sub
 
-    Protected Overrides Sub OnMenuCreateInnerSetFunction(ByVal MySender As Object, ByVal e As EventArgs)
+    Protected Sub OnMenuCreateInnerSetFunction(ByVal MySender As Object, ByVal e As EventArgs)
         If (MySender Is Nothing) Then
             Return
 

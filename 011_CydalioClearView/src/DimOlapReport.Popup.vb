@@ -438,4 +438,22 @@ Partial Public Class DimOlapReport
         MenuAddToEditor.DropDownItems.Add(NewMenu)
     End Sub
 
+
+' Moved out of DimOlapReport.15.vb: the item drag override of a base handler 006 left out; nothing wires ItemDrag to it.
+    ''' <summary>
+    ''' The selected object type picks the drag payload: 0 member, 1 level, 2 hierarchy, 3 measure.
+    ''' Any other value starts no drag.
+    ''' </summary>
+    Protected Overrides Sub OnDimensionSourceItemDrag(ByVal MySender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+        Select Case MySelectedObjectType
+            Case 0
+                DragSelectedMember(e)
+            Case 1
+                DragSelectedLevel(e)
+            Case 2
+                DragSelectedHierarchy(e)
+            Case 3
+                DragSelectedMeasure(e)
+        End Select
+    End Sub
 End Class
