@@ -58,6 +58,13 @@ Namespace Connectors.Olap
         PredefinedList = 5
         PredefinedList_Edit = 6
         PredefinedList_Clear = 7
+        ' Where the filters are shown, which 011's FilterSource lays its grid out by.
+        DisplayFiltersOnRowsAxis
+        DisplayFiltersOnColumnsAxis
+        DisplayFiltersOnSlicerAxis
+        DisplayFiltersOnOrAboveRowsAxis
+        DisplayFiltersOnOrAboveColumnsAxis
+        DisplayFiltersOnOrAboveSlicerAxis
     End Enum
 
     ''' <summary>
