@@ -804,7 +804,7 @@ Partial Public Class FilterSource
                 ' Without a current document there is nothing to cascade to, so the click falls
                 ' back to deleting the filter.
                 If MyDocument Is Nothing Then
-                    MyPivotTable.DoThisOperation(PivotTableOperations.DoDeleteFilter, MyObject)
+                    MyPivotTable.DoThisOperation(PivotTableOperations.RemoveFilter, MyObject)
                     Exit Sub
                 End If
 
@@ -893,7 +893,7 @@ Partial Public Class FilterSource
                     End If
 
                 Else
-                    MyPivotTable.DoThisOperation(PivotTableOperations.DoDeleteFilter, MyObject)
+                    MyPivotTable.DoThisOperation(PivotTableOperations.RemoveFilter, MyObject)
                 End If
 
             End If
@@ -1117,7 +1117,7 @@ Partial Public Class FilterSource
 
                 'Fill the background of the main drop area
                 e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
-                Using MyGradientBrush As New LinearGradientBrush(MyRectangle, Me.DataBackColor1, Me.DataBackColor2, LinearGradientMode.Vertical)
+                Using MyGradientBrush As New LinearGradientBrush(MyRectangle, Me.DataBackColor1, Me.DataBackColor2, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
                     e.Graphics.FillRectangle(MyGradientBrush, MyRectangle)
                 End Using
 
@@ -1160,7 +1160,7 @@ Partial Public Class FilterSource
                 Else
 
                     e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
-                    Using MyGradientBrush As New LinearGradientBrush(MyRectangle, Me.DataBackColor1, Me.DataBackColor2, LinearGradientMode.Vertical)
+                    Using MyGradientBrush As New LinearGradientBrush(MyRectangle, Me.DataBackColor1, Me.DataBackColor2, System.Drawing.Drawing2D.LinearGradientMode.Vertical)
                         e.Graphics.FillRectangle(MyGradientBrush, MyRectangle)
                     End Using
 
