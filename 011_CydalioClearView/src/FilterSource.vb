@@ -982,6 +982,15 @@ Partial Public Class FilterSource
     End Property
 
     ''' <summary>
+    ''' Records where the left button went down and the cell under it, which FilterSource_MouseMove
+    ''' reads to start a drag only while the pointer stays over that cell.
+    ''' </summary>
+    Private Sub FilterSource_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        mvarPtDown = e.Location
+        mvarCellDrag = Me.GetCellRange(Me.MouseRow, Me.MouseCol)
+    End Sub
+
+    ''' <summary>
     ''' Starts a copy drag of the pressed filter's Tag, or of the pressed hierarchy.
     ''' </summary>
     Private Sub FilterSource_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
