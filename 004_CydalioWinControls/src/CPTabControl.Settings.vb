@@ -2,7 +2,7 @@ Imports Cydalio.Common.Constants
 
 ''' <summary>
 ''' Appearance settings that the dialogs' designers set on the tab control (006's
-''' DialogPivotCalculatedMember, FormNamedSet). ShowTabs shows or hides the tab strip (HideTabs); the
+''' DialogPivotCalculatedMember, FormNamedSet, FormCalculatedSet). ShowTabs shows or hides the tab strip (HideTabs); the
 ''' control keeps the others as stored values, its painting using its own colours and look (TabLook,
 ''' SuperHeaderType, CPColorSchema).
 ''' </summary>
@@ -30,6 +30,17 @@ Partial Public Class CPTabControl
     Public Property HotTracking As Boolean
     Public Property OwnerDraw As Boolean
     Public Property TextSelectedColor As Color
+    Public Property TextColorSelected As Color
+    Public Property DrawShadow As Boolean
+    Public Property EdgeColor As Color
+    Public Property Flat As Boolean
+    Public Property GradientColor As Color
+    Public Property HighlightColor As Color
+    Public Property HotTrack As Boolean
+    Public Property LookSchema As ColorSchemaEnum
+    Public Property RoundedCorners As Boolean
+    Public Property ScrollButtons As Boolean
+    Public Property ShowHeader As Boolean
 
     Public Property ShowTabs As Boolean
         Get

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Settings that the dialogs' designers set on a tab page (006's DialogPivotCalculatedMember,
-''' FormNamedSet),
+''' FormNamedSet, FormCalculatedSet),
 ''' kept as stored values: the tab control lays out and paints the header itself.
 ''' </summary>
 Partial Public Class CPTabPage
@@ -11,5 +11,7 @@ Partial Public Class CPTabPage
     Public Property HeaderImage As Image
     Public Property LargeImage As Image
     Public Property SuperToolTip As Object
+    Public Property BackColorBegin As Color
+    Public Property BackColorEnd As Color
 
 End Class
