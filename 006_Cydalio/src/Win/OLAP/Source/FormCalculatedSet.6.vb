@@ -22,40 +22,6 @@ Namespace Win.OLAP.Source
 #Region "Methods "
 
 
-        ''' <summary>
-        ''' Maps a dropped cube item to its name and inserts it. Only the exact types listed count,
-        ''' so subclasses and any other object add nothing.
-        ''' </summary>
-        Private Sub DropItemOnEditor(ByRef MyData As Object)
-
-            Dim _MemberName As String
-
-            If MyData Is Nothing Then Return
-
-            _MemberName = String.Empty
-
-            ' Cases are tested in order and compare exact runtime types. The first match supplies
-            ' the name.
-            Select Case True
-                Case MyData.GetType Is GetType(Dimension)
-                    _MemberName = CType(MyData, Dimension).DimensionName
-                Case MyData.GetType Is GetType(Hierarchy)
-                    _MemberName = CType(MyData, Hierarchy).HierarchyName
-                Case MyData.GetType Is GetType(Level)
-                    _MemberName = CType(MyData, Level).LevelName
-                Case MyData.GetType Is GetType(Member)
-                    _MemberName = CType(MyData, Member).MemberName
-                Case MyData.GetType Is GetType(Measure)
-                    _MemberName = CType(MyData, Measure).MeasureName
-            End Select
-
-            'If there is no name do not add the item
-            If String.IsNullOrEmpty(_MemberName) Then Return
-
-            Me.InsertItemInEditor(_MemberName)
-
-        End Sub
-
         Private Sub UpdateButtonStatus()
 
         End Sub
@@ -78,7 +44,7 @@ Namespace Win.OLAP.Source
 
             If Me.mvarCaller Is Nothing Then Return False
 
-            _MyName = CStr(Me.tbName.Text)
+            _MyName = CStr(Me.TextBoxMemberName.Text)
 
             Select Case True
 
@@ -87,9 +53,9 @@ Namespace Win.OLAP.Source
                 Case Me.mvarCaller.GetType.BaseType Is GetType(PivotTable)
 
                     _PivotTable = CType(Me.mvarCaller, PivotTable)
-                    If _PivotTable.Parser Is Nothing Then Return False
+                    If _PivotTable.ParserBuilder Is Nothing Then Return False
 
-                    _Object = _PivotTable.Parser.GetParserObjects(OlapParser.ParserObjectEnum.CalculatedSet)
+                    _Object = _PivotTable.ParserBuilder.ParserObjects(OlapParser.ParserObjectEnum.CalculatedSet)
 
                     ' With no calculated sets defined yet, any name is free.
                     If _Object Is Nothing Then Return True
@@ -105,15 +71,15 @@ Namespace Win.OLAP.Source
 
                             ' Exact type check, so entries holding a subclass of CalculatedSet are
                             ' ignored.
-                            If _ParserObject.DataObject IsNot Nothing AndAlso _ParserObject.DataObject.GetType Is GetType(Connectors.Olap.CalculatedSet) Then
-                                _CalculatedSet = CType(_ParserObject.DataObject, CalculatedSet)
+                            If _ParserObject.ServerObject IsNot Nothing AndAlso _ParserObject.ServerObject.GetType Is GetType(Connectors.Olap.CalculatedSet) Then
+                                _CalculatedSet = CType(_ParserObject.ServerObject, CalculatedSet)
                                 If String.Equals(_CalculatedSet.UniqueName, Me.mvarCalculatedSet.UniqueName) Then
-                                    If String.Equals(_MyName, Me.mvarCalculatedSet.CalculatedSetName) Then Return True
+                                    If String.Equals(_MyName, Me.mvarCalculatedSet.Name) Then Return True
                                     ' Reached only when the name has changed, so the set's old
                                     ' name cannot equal the entered one.
-                                    ErrMsg.Add(_CalculatedSet.CalculatedSetName)
+                                    ErrMsg.Add(_CalculatedSet.Name)
                                 Else
-                                    ErrMsg.Add(_CalculatedSet.CalculatedSetName)
+                                    ErrMsg.Add(_CalculatedSet.Name)
                                 End If
                             End If
 
@@ -132,9 +98,9 @@ Namespace Win.OLAP.Source
 
                         For Each _ParserObjectDef In _Object
 
-                            If _ParserObjectDef.DataObject IsNot Nothing AndAlso _ParserObjectDef.DataObject.GetType Is GetType(Connectors.Olap.CalculatedSet) Then
+                            If _ParserObjectDef.ServerObject IsNot Nothing AndAlso _ParserObjectDef.ServerObject.GetType Is GetType(Connectors.Olap.CalculatedSet) Then
                                 'The Calculated Set name is already in use
-                                If String.Equals(CType(_ParserObjectDef.DataObject, CalculatedSet).CalculatedSetName, _MyName) Then Return False
+                                If String.Equals(CType(_ParserObjectDef.ServerObject, CalculatedSet).Name, _MyName) Then Return False
                             End If
 
                         Next
@@ -149,7 +115,7 @@ Namespace Win.OLAP.Source
                         For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
                             ' ToUpper makes this comparison case-insensitive under the current
                             ' culture, e.g. "top10" matches "TOP10".
-                            If _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper Then Return True
+                            If _CalculatedSet.Name.ToUpper = _MyName.ToUpper Then Return True
                         Next
                     End If
 
@@ -159,7 +125,7 @@ Namespace Win.OLAP.Source
 
                     If Me.mvarHierarchy.CalculatedSets(True).Count > 0 Then
                         For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
-                            If _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper Then Return True
+                            If _CalculatedSet.Name.ToUpper = _MyName.ToUpper Then Return True
                         Next
                     End If
 
@@ -182,14 +148,14 @@ Namespace Win.OLAP.Source
             Dim _BreakCondition As Boolean
 
             If Me.mvarHierarchy Is Nothing Then Return False
-            _MyName = CStr(Me.tbName.Text)
+            _MyName = CStr(Me.TextBoxMemberName.Text)
 
             If Me.mvarHierarchy Is Nothing Then Return False
             ' Checked before iterating, so an empty list returns False without walking it.
             If Me.mvarHierarchy.CalculatedSets(True).Count <= 0 Then Return False
 
             For Each _CalculatedSet In Me.mvarHierarchy.CalculatedSets(False)
-                _BreakCondition = _CalculatedSet.CalculatedSetName.ToUpper = _MyName.ToUpper
+                _BreakCondition = _CalculatedSet.Name.ToUpper = _MyName.ToUpper
                 If _BreakCondition Then Return True
             Next
 

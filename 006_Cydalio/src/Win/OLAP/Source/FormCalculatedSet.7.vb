@@ -33,22 +33,16 @@ Partial Public Class FormCalculatedSet
             Select Case MyValue
                 Case ColorSchemaEnum.VisualStyleBlue2005
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
-                    Me.PanelMain.BackColor = ColorBlue2005
                 Case ColorSchemaEnum.VisualStyleSilver2005
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Silver
-                    Me.PanelMain.BackColor = ColorSilver2005
                 Case ColorSchemaEnum.VisualStyleBlack2005
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Black
-                    Me.PanelMain.BackColor = ColorBlack2005
                 Case ColorSchemaEnum.VisualStyleBlue2010
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Blue
-                    Me.PanelMain.BackColor = ColorBlue2010
                 Case ColorSchemaEnum.VisualStyleSilver2010
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Silver
-                    Me.PanelMain.BackColor = ColorSilver2010
                 Case ColorSchemaEnum.VisualStyleBlack2010
                     Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2010Black
-                    Me.PanelMain.BackColor = ColorBlack2010
             End Select
         End Set
     End Property
@@ -64,7 +58,7 @@ Partial Public Class FormCalculatedSet
         '	Make sure the formula member is valid:
         '	--------------------------------------
 
-        If String.IsNullOrEmpty(Trim(Me.TextBoxCalculatedSet.Text)) Then
+        If String.IsNullOrEmpty(Trim(Me.MdxEditor.MdxCommand)) Then
 
             MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -72,7 +66,7 @@ Partial Public Class FormCalculatedSet
 
         End If
 
-        If String.IsNullOrEmpty(Trim(Me.InputName.Text)) Then
+        If String.IsNullOrEmpty(Trim(Me.TextBoxMemberName.Text)) Then
 
             MessageBox.Show("Enter a valid name for the calculated member.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -80,7 +74,7 @@ Partial Public Class FormCalculatedSet
 
         End If
 
-        If Not Me.ValidateCalculatedSetName() Then
+        If Not Me.IsValidName() Then
 
             MessageBox.Show("Calculated Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -97,11 +91,11 @@ Partial Public Class FormCalculatedSet
         End If
 
         ' Only the formula is stored trimmed. Name and Caption keep the text exactly as typed.
-        mvarCalculatedSet.Formula = Trim(Me.TextBoxCalculatedSet.Text)
+        mvarCalculatedSet.Expression = Trim(Me.MdxEditor.MdxCommand)
 
-        mvarCalculatedSet.Name = Me.InputName.Text
+        mvarCalculatedSet.Name = Me.TextBoxMemberName.Text
 
-        mvarCalculatedSet.Caption = Me.InputName.Text
+        mvarCalculatedSet.Caption = Me.TextBoxMemberName.Text
 
         ' The unique name is the entered name in brackets, so "Top Sellers" becomes "[Top
         ' Sellers]". The name is not trimmed, so any surrounding spaces end up inside the
@@ -112,7 +106,7 @@ Partial Public Class FormCalculatedSet
 
     End Function
 
-    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
 
         mvarDialogOk = False
 
@@ -120,133 +114,14 @@ Partial Public Class FormCalculatedSet
 
     End Sub
 
-    Private Sub MenuFileGenerate_Click(ByVal MySender As Object, ByVal e As EventArgs)
-
-        Dim mvarFormulaExpression As String
-        Dim mvarFormulaParser As Cydalio.OlapParser.ParserObjects
-        Dim mvarFilterMembers As DialogSelectFilterMembers
-
-        ' Generating needs a hierarchy with at least one member. Otherwise it returns without
-        ' showing anything.
-        If (mvarHierarchy Is Nothing) Then
-
-            Exit Sub
-
-        End If
-
-        If (mvarHierarchy.Members Is Nothing) Then
-
-            Exit Sub
-
-        End If
-
-        If (mvarHierarchy.Members.Count <= 0) Then
-
-            Exit Sub
-
-        End If
-
-        mvarFormulaParser = New Cydalio.OlapParser.ParserObjects()
-
-        mvarFormulaExpression = String.Empty
-
-        '	Create a New Dialog:
-        '	--------------------
-
-        mvarFilterMembers = New DialogSelectFilterMembers(mvarHierarchy, Me.MemberType, True)
-
-        Try
-
-            '	Process the Dialog:
-            '	-------------------
-
-            With mvarFilterMembers
-
-                .ImageList = Me.ImageList16
-
-                .MultiSelect = True
-
-                .ShowDialog(Me)
-
-                If .DialogOk Then
-
-                    ' Results are taken only when the user confirmed. On cancel the parser stays
-                    ' the empty one created above, so nothing is inserted.
-                    mvarFormulaParser = .FormulaParser
-
-                    mvarFormulaExpression = .FormulaExpression
-
-                End If
-
-            End With
-
-        Finally
-
-            ' Disposed in Finally so the selection dialog is released even if showing it or
-            ' reading its results throws.
-            If (Not mvarFilterMembers Is Nothing) Then
-
-                mvarFilterMembers.Dispose()
-
-            End If
-
-        End Try
-
-        '	Insert the Selected Members into the Formula:
-        '	---------------------------------------------
-
-        If (mvarFormulaParser IsNot Nothing) AndAlso (mvarFormulaParser.Count > 0) AndAlso Not String.IsNullOrEmpty(mvarFormulaExpression) Then
-
-            ' Reached only with at least one parsed member and a non-empty expression.
-            mvarFormulaExpression = FormatExpression(mvarFormulaExpression)
-
-            ' Inserts at the caret and keeps the existing formula text.
-            Me.TextBoxCalculatedSet.ActiveTextAreaControl.TextArea.InsertString(mvarFormulaExpression)
-
-        End If
-
-    End Sub
-
-    Private Sub MenuFileSave_Click(ByVal MySender As Object, ByVal e As EventArgs)
-
-        Dim mvarErr As Boolean
-
-        mvarErr = (mvarHierarchy Is Nothing)
-
-        If (mvarErr = True) Then
-
-            Exit Sub
-
-        End If
-
-        mvarErr = Not Me.PrepareCalculatedSet()
-
-        If (mvarErr = True) Then
-
-            Exit Sub
-
-        End If
-
-        mvarErr = (mvarCalculatedSet Is Nothing)
-
-        If (mvarErr = True) Then
-
-            Exit Sub
-
-        End If
-
-        ' Saving does not close the dialog or change the confirmed flag.
-        mvarHierarchy.SaveCalculatedSet(mvarCalculatedSet)
-
-    End Sub
 
     Private Sub OnButtonHelpClick(ByVal MySender As Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
-        If String.IsNullOrEmpty(Trim(Me.TextBoxCalculatedSet.Text)) Then
+        If String.IsNullOrEmpty(Trim(Me.MdxEditor.MdxCommand)) Then
 
             MessageBox.Show("Formula cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -254,7 +129,7 @@ Partial Public Class FormCalculatedSet
 
         End If
 
-        If String.IsNullOrEmpty(Trim(Me.InputName.Text)) Then
+        If String.IsNullOrEmpty(Trim(Me.TextBoxMemberName.Text)) Then
 
             MessageBox.Show("Enter a valid name for the calculated member.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -262,7 +137,7 @@ Partial Public Class FormCalculatedSet
 
         End If
 
-        If (Not Me.ValidateCalculatedSet()) Then
+        If (Not Me.IsValidName()) Then
 
             MessageBox.Show("Calculated Set by this name already exists.", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
@@ -276,15 +151,14 @@ Partial Public Class FormCalculatedSet
 
         End If
 
-        mvarCalculatedSet.Formula = Trim(Me.TextBoxCalculatedSet.Text)
+        mvarCalculatedSet.Expression = Trim(Me.MdxEditor.MdxCommand)
 
-        mvarCalculatedSet.Name = Me.InputName.Text
+        mvarCalculatedSet.Name = Me.TextBoxMemberName.Text
 
-        mvarCalculatedSet.Caption = Me.InputName.Text
+        mvarCalculatedSet.Caption = Me.TextBoxMemberName.Text
 
         mvarCalculatedSet.UniqueName = "[" & mvarCalculatedSet.Name & "]"
 
-        mvarCalculatedSet.Description = Me.InputDescription.Text
 
         ' This is the only place the dialog is marked as confirmed, after every check has passed.
         ' Hiding rather than closing keeps the set available to the caller.
@@ -342,30 +216,30 @@ Partial Public Class FormCalculatedSet
 
     Friend Sub SetPanelStatus(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True)
 
-        Me.ToolStripStatusLabelTitle.Text = MyText
+        Me.SBPanelStatus.Text = MyText
 
         ' The bar shows 50 only when text is given and the progress flag is set. It shows 0
         ' otherwise.
         If MySetProgressBar Then
 
-            If Me.ToolStripStatusLabelTitle.Text = "" Then
+            If Me.SBPanelStatus.Text = "" Then
 
-                Me.StatusProgressBar.Value = 0
+                Me.SBProgressBar.Value = 0
 
             Else
 
-                Me.StatusProgressBar.Value = 50
+                Me.SBProgressBar.Value = 50
 
             End If
 
         Else
 
-            Me.StatusProgressBar.Value = 0
+            Me.SBProgressBar.Value = 0
 
         End If
 
         ' Repaints at once so the message shows even before control returns to the message loop.
-        Me.StatusStripMain.Refresh()
+        Me.CVSTatusBar.Refresh()
 
     End Sub
 

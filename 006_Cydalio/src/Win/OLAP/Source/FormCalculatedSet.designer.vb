@@ -252,17 +252,17 @@ Partial Class FormCalculatedSet
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.RoundedCorners = False
         Me.TabCubeObjects.ScrollButtons = True
-        Me.TabCubeObjects.SelectedIndex = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageDimensions
+        Me.TabCubeObjects.SelectedPageIndex = 0
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
         Me.TabCubeObjects.ShowHeader = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 471)
         Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Gradient
-        Me.TabCubeObjects.TabAreaBackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(242, Byte), Integer))
+        Me.TabCubeObjects.TabAreaColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(242, Byte), Integer))
         Me.TabCubeObjects.TabBackColor = System.Drawing.Color.White
         Me.TabCubeObjects.TabBorderColor = System.Drawing.SystemColors.ControlDark
         Me.TabCubeObjects.TabIndex = 0
         Me.TabCubeObjects.TabLook = Cydalio.Win.Controls.TabLookEnum.Office2007
-        Me.TabCubeObjects.TextAlign = System.Drawing.StringAlignment.Near
+        Me.TabCubeObjects.TextAlignment = System.Drawing.StringAlignment.Near
         Me.TabCubeObjects.TextColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.TabCubeObjects.TextColorSelected = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         '
@@ -282,7 +282,7 @@ Partial Class FormCalculatedSet
         Me.PageDimensions.SuperToolTip = Nothing
         Me.PageDimensions.TabIndex = 0
         Me.PageDimensions.Text = "Dimensions"
-        Me.PageDimensions.ToolTipText = ""
+        Me.PageDimensions.ToolTip = ""
         '
         'PageMeasures
         '
@@ -300,7 +300,7 @@ Partial Class FormCalculatedSet
         Me.PageMeasures.SuperToolTip = Nothing
         Me.PageMeasures.TabIndex = 1
         Me.PageMeasures.Text = "Measures"
-        Me.PageMeasures.ToolTipText = ""
+        Me.PageMeasures.ToolTip = ""
         '
         'PageSets
         '
@@ -318,7 +318,7 @@ Partial Class FormCalculatedSet
         Me.PageSets.SuperToolTip = Nothing
         Me.PageSets.TabIndex = 2
         Me.PageSets.Text = "Sets"
-        Me.PageSets.ToolTipText = ""
+        Me.PageSets.ToolTip = ""
         '
         'PageFunctions
         '
@@ -336,7 +336,7 @@ Partial Class FormCalculatedSet
         Me.PageFunctions.SuperToolTip = Nothing
         Me.PageFunctions.TabIndex = 3
         Me.PageFunctions.Text = "MDX Functions"
-        Me.PageFunctions.ToolTipText = ""
+        Me.PageFunctions.ToolTip = ""
         '
         'TabMain
         '
