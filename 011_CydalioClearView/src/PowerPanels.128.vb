@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
                     Me.SBPanelServer.Text = pivotCube.Server.Name
                     Me.SBPanelDatabase.Text = pivotCube.Database.Name
                     Me.SBPanelCube.Text = pivotCube.Name
-                    Me.SBPanelCube.ToolTip = pivotTbl.CubeDescription
+                    Me.SBPanelCube.ToolTip = pivotTbl.QueryDataSource.DisplayName
 
                     Dim pvtData As PivotData
                     pvtData = CType(pivotTbl.PivotData, PivotData)
@@ -132,13 +132,13 @@ Partial Public Class PowerPanels
                         Exit Sub
                     End If
 
-                    If pivotTbl.Connection Is Nothing Then
+                    If pivotTbl.QueryDataSource Is Nothing Then
                         Exit Sub
                     End If
 
-                    Me.SBPanelServer.Text = pivotTbl.Connection.ServerName
-                    Me.SBPanelDatabase.Text = pivotTbl.Connection.DatabaseName
-                    Me.SBPanelCube.Text = pivotTbl.Connection.CubeName
+                    Me.SBPanelServer.Text = pivotTbl.QueryDataSource.ServerName
+                    Me.SBPanelDatabase.Text = pivotTbl.QueryDataSource.DatabaseName
+                    Me.SBPanelCube.Text = pivotTbl.QueryDataSource.CubeName
                     Me.SBPanelCube.ToolTip = ""
 
                     Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pivotTbl.DataTable.Rows.Count.ToString + " ,"
@@ -163,9 +163,9 @@ Partial Public Class PowerPanels
                 If Not (sqlTbl.Server Is Nothing) Then
                     Me.SBPanelServer.Text = sqlTbl.Server.Name
                     Me.SBPanelDatabase.Text = sqlTbl.Server.Database.Name
-                ElseIf Not (sqlTbl.Connection Is Nothing) Then
-                    Me.SBPanelServer.Text = sqlTbl.Connection.ServerName
-                    Me.SBPanelDatabase.Text = sqlTbl.Connection.DatabaseName
+                ElseIf Not (sqlTbl.QueryDataSource Is Nothing) Then
+                    Me.SBPanelServer.Text = sqlTbl.QueryDataSource.ServerName
+                    Me.SBPanelDatabase.Text = sqlTbl.QueryDataSource.DatabaseName
                 End If
 
                 ' SQL and DAX results report rows and columns only, with no cell count. The cube
@@ -220,7 +220,7 @@ Partial Public Class PowerPanels
                 Me.SBPanelServer.Text = segCube.Server.Name
                 Me.SBPanelDatabase.Text = segCube.Database.Name
                 Me.SBPanelCube.Text = segCube.Name
-                Me.SBPanelCube.ToolTip = segCntrl.CubeDescription
+                Me.SBPanelCube.ToolTip = segCntrl.QueryDataSource.DisplayName
 
             Case TypeOf activeDoc.Content Is RankTrendTable
 
@@ -244,7 +244,7 @@ Partial Public Class PowerPanels
                 Me.SBPanelServer.Text = rtCube.Server.Name
                 Me.SBPanelDatabase.Text = rtCube.Database.Name
                 Me.SBPanelCube.Text = rtCube.Name
-                Me.SBPanelCube.ToolTip = rtTable.CubeDescription
+                Me.SBPanelCube.ToolTip = rtTable.QueryDataSource.DisplayName
 
             Case Else
 
