@@ -53,7 +53,7 @@ Partial Public Class CubeObjectsSource
             Case oItem.Tag.GetType Is GetType(Hierarchy)
                 oHierarchy = CType(oItem.Tag, Hierarchy)
 
-                If oHierarchy.AllowMeasureGroups Then
+                If oHierarchy.IsMeasureHierarchy Then
                     oMeasureGroup = Nothing
 
                     ' Levels(0) requires the hierarchy to have at least one level; an empty Levels
@@ -90,7 +90,7 @@ Partial Public Class CubeObjectsSource
 
                         oHierarchy = CType(Me.SelectedNode.Tag, Hierarchy)
 
-                        If oHierarchy.AllowMeasureGroups Then
+                        If oHierarchy.IsMeasureHierarchy Then
                             ' Image index 79 is used for both the normal and the selected image.
                             oNode = New TreeNode(oMeasureGroup.ToString, 79, 79)
                             oNode.Tag = oMeasureGroup
@@ -111,7 +111,7 @@ Partial Public Class CubeObjectsSource
                     Return
                 End If
 
-                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, oHierarchy, Images, ColorSchema, CType(Me, ISuperToolTip))
+                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, oHierarchy, ImageList, ColorSchema, CType(Me, ISuperToolTip))
                 Try
                     ' The member is cleared so the dialog opens without an existing member.
                     dlgPivotCalculatedMember.CalculatedMember = Nothing
@@ -145,7 +145,7 @@ Partial Public Class CubeObjectsSource
                     Return
                 End If
 
-                dlgCalculatedSet = New FormCalculatedSet(Me, oHierarchy, Images, ColorSchema, CType(Me, ISuperToolTip))
+                dlgCalculatedSet = New FormCalculatedSet(Me, oHierarchy, ImageList, ColorSchema, CType(Me, ISuperToolTip))
                 Try
                     dlgCalculatedSet.CalculatedSet = Nothing
                     dlgCalculatedSet.ShowDialog(Me)
@@ -172,7 +172,7 @@ Partial Public Class CubeObjectsSource
 
                 ' Measures are defined against the cube's calculated-members hierarchy, not a
                 ' hierarchy taken from the Tag.
-                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, CType(Me.Cube.CalculatedMembersHierarchy, Hierarchy), Images, ColorSchema, CType(Me, ISuperToolTip))
+                dlgPivotCalculatedMember = New DialogPivotCalculatedMember(Me, CType(Me.Cube.MeasureHeirarchy, Hierarchy), ImageList, ColorSchema, CType(Me, ISuperToolTip))
                 Try
                     dlgPivotCalculatedMember.CalculatedMember = Nothing
                     dlgPivotCalculatedMember.ShowDialog(Me)
@@ -188,7 +188,7 @@ Partial Public Class CubeObjectsSource
 
                 If Not oCalculatedMember Is Nothing Then
                     ' The conversion can yield Nothing, and in that case nothing is added.
-                    oNewMeasure = CType(Measure.FromCalculatedMember(oCalculatedMember, oMeasureGroup), Measure)
+                    oNewMeasure = CType(oCalculatedMember.GetMeasure(oMeasureGroup), Measure)
 
                     If oNewMeasure Is Nothing Then
                         Return
@@ -274,7 +274,7 @@ Partial Public Class CubeObjectsSource
 
                 oNamedSet = Nothing
 
-                dlgNamedSet = New FormNamedSet(Me, oNamedSetGroup, Images, ColorSchema, CType(Me, ISuperToolTip))
+                dlgNamedSet = New FormNamedSet(Me, oNamedSetGroup, ImageList, ColorSchema, CType(Me, ISuperToolTip))
                 Try
                     dlgNamedSet.NamedSet = Nothing
                     dlgNamedSet.ShowDialog(Me)
@@ -291,7 +291,7 @@ Partial Public Class CubeObjectsSource
                 If Not oNamedSet Is Nothing Then
                     ' The named set is stored on its group, and then the tree is refreshed to show
                     ' it.
-                    oNamedSetGroup.Add(oNamedSet)
+                    oNamedSetGroup.NamedSets.Add(oNamedSet)
 
                     OnMenuRefresh(Nothing, EventArgs.Empty)
                 End If

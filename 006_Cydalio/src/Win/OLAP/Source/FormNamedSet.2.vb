@@ -6,10 +6,13 @@ Partial Public Class FormNamedSet
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IColorSchema, ISuperToolTip
 
-    Public ReadOnly Property NamedSet() As Cydalio.Connectors.Olap.NamedSet
+    Public Property NamedSet() As Cydalio.Connectors.Olap.NamedSet
         Get
             Return mvarNamedSet
         End Get
+        Set(ByVal MyValue As Cydalio.Connectors.Olap.NamedSet)
+            mvarNamedSet = MyValue
+        End Set
     End Property
     Public ReadOnly Property NamedSetGroup() As Cydalio.Connectors.Olap.NamedSetGroup
         Get
