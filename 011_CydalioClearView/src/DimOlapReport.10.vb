@@ -124,10 +124,10 @@ Partial Public Class DimOlapReport
 
                 If OlapCalculatedMember IsNot Nothing Then
 
-                    ' The tree is updated through OnRefresh, not by adding a node here as the
+                    ' The tree is updated through OnMenuRefresh, not by adding a node here as the
                     ' measure and group branches do.
                     OlapHierarchy.AddCalculatedMember(OlapCalculatedMember)
-                    OnRefresh(Nothing, EventArgs.Empty)
+                    OnMenuRefresh(Nothing, EventArgs.Empty)
 
                 End If
 
@@ -152,7 +152,7 @@ Partial Public Class DimOlapReport
                 If OlapCalculatedSet IsNot Nothing Then
 
                     OlapHierarchy2.AddCalculatedSet(OlapCalculatedSet)
-                    OnRefresh(Nothing, EventArgs.Empty)
+                    OnMenuRefresh(Nothing, EventArgs.Empty)
 
                 End If
 
@@ -258,7 +258,7 @@ Partial Public Class DimOlapReport
                 If OlapNamedSet IsNot Nothing Then
 
                     TargetNamedSetGroup.AddNamedSet(OlapNamedSet)
-                    OnRefresh(Nothing, EventArgs.Empty)
+                    OnMenuRefresh(Nothing, EventArgs.Empty)
 
                 End If
 
