@@ -215,7 +215,7 @@ Partial Public Class PowerPanels
 				' Only a Tag whose exact type is PivotGraphQuery adds a graph. Any other Tag
 				' object is ignored without notice.
 				If MyDesignData.GetType() Is GetType(Cydalio.Solutions.PivotGraphQuery) Then
-					MyDesignSheet.AddPivotGraph(CType(MyDesignData, Cydalio.Solutions.PivotGraphQuery))
+					MyDesignSheet.AddPivotGraph2d(CType(MyDesignData, Cydalio.Solutions.PivotGraphQuery))
 				End If
 		End Select
 	End Sub

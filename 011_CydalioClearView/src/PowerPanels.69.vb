@@ -173,7 +173,7 @@ Partial Public Class PowerPanels
         tMyPivotTable = CType(Me.CurrentSheet, CVReportSheet)
         If tMyPivotTable Is Nothing Then Exit Sub
 
-        tMyPivotTable.AddPivotGraph(CType(Me.RSBPivotGraph2D.Tag, PivotGraphQuery), True)
+        tMyPivotTable.AddPivotGraph2dMore(CType(Me.RSBPivotGraph2D.Tag, PivotGraphQuery), True)
 
     End Sub
 
