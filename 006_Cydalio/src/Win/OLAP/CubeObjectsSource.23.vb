@@ -68,11 +68,11 @@ Partial Public Class CubeObjectsSource
                 End If
                 ' The user confirms before the parent is looked up. If the member has no parent
                 ' hierarchy, nothing is removed and nothing is refreshed, even after Yes.
-                mySelectedHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember).ParentHierarchy
+                mySelectedHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 If mySelectedHier Is Nothing Then
                     Exit Sub
                 End If
-                mySelectedHier.Remove(mySelectedNode)
+                mySelectedHier.RemoveCalculatedMember(mySelectedNode)
                 ' The refresh is called directly with a Nothing sender. Here the selection stays
                 ' where it is.
                 Me.OnMenuRefresh(Nothing, System.EventArgs.Empty)
@@ -84,11 +84,11 @@ Partial Public Class CubeObjectsSource
                 If MessageBox.Show(myCalculatedSetName, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
                     Exit Sub
                 End If
-                mySetHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                mySetHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                 If mySetHier Is Nothing Then
                     Exit Sub
                 End If
-                mySetHier.Remove(mySelectedCalculatedSet)
+                mySetHier.RemoveCalculatedSet(mySelectedCalculatedSet)
                 Me.OnMenuRefresh(Nothing, System.EventArgs.Empty)
 
             Case MyMenuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.MeasureGroup) 'Delete MeasureGroup
@@ -99,11 +99,11 @@ Partial Public Class CubeObjectsSource
                     Exit Sub
                 End If
                 ' A measure group is removed through its parent level, not through a hierarchy.
-                mySelectedLevel = mySelectedMeasureGroup.ParentLevel
+                mySelectedLevel = mySelectedMeasureGroup.Level
                 If mySelectedLevel Is Nothing Then
                     Exit Sub
                 End If
-                mySelectedLevel.Remove(mySelectedMeasureGroup)
+                mySelectedLevel.RemoveMeasureGroup(mySelectedMeasureGroup)
                 ' Moves the selection to the parent before refreshing, so the node of the removed
                 ' group is not the one left selected. When the selected node is a root node, the
                 ' group is still removed but neither the move nor the refresh happens here.
@@ -119,7 +119,7 @@ Partial Public Class CubeObjectsSource
                 If MessageBox.Show(myMeasureName, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.No Then
                     Exit Sub
                 End If
-                myParentMeasureGroup = mySelectedMeasure.ParentMeasureGroup
+                myParentMeasureGroup = mySelectedMeasure.MeasureGroup
                 If myParentMeasureGroup Is Nothing Then
                     Exit Sub
                 End If
@@ -170,51 +170,51 @@ Partial Public Class CubeObjectsSource
         Select Case True
             Case MyMenuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) 'Edit Calculated Member
                 objectSelectedNode = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember)
-                selectedHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember).ParentHierarchy
+                selectedHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 ' The parent hierarchy is checked before the dialog opens, so a member without one
                 ' is never shown for editing.
                 If selectedHier Is Nothing Then
                     Exit Sub
                 End If
                 myRes = False
-                MyDialogPivotCalculatedMember = New Cydalio.Win.OLAP.Source.DialogPivotCalculatedMember(Me, objectSelectedNode, CType(Me.ImageList, System.Windows.Forms.ImageList), GetColorSchemaEnum(), Me)
+                MyDialogPivotCalculatedMember = New Cydalio.Win.OLAP.Source.DialogPivotCalculatedMember(Me, objectSelectedNode, CType(Me.ImageList, System.Windows.Forms.ImageList), Me.ColorSchema, Me)
                 Try
                     MyDialogPivotCalculatedMember.LoadCalculatedMember(objectSelectedNode)
                     MyDialogPivotCalculatedMember.ShowDialog(Me)
                     ' ClickedSave is read before the dialog is disposed. Update and the refresh
                     ' run only after Save; closing the dialog any other way skips them.
-                    If MyDialogPivotCalculatedMember.ClickedSave Then
+                    If MyDialogPivotCalculatedMember.DialogOk Then
                         myRes = True
                     End If
                 Finally
                     If Not MyDialogPivotCalculatedMember Is Nothing Then MyDialogPivotCalculatedMember.Dispose()
                 End Try
                 If myRes Then
-                    selectedHier.Update(objectSelectedNode)
+                    selectedHier.EditCalculatedMember(objectSelectedNode)
                     Me.OnMenuRefresh(Nothing, System.EventArgs.Empty)
                 End If
 
             Case MyMenuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
                 selectedCalculatedSet = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet)
-                selectedSetHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                selectedSetHier = CType(MyMenuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                 ' A set without a hierarchy is never opened for editing, because there is nothing
                 ' to call Update on.
                 If selectedSetHier Is Nothing Then
                     Exit Sub
                 End If
                 mySetRes = False
-                myFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, selectedCalculatedSet, CType(Me.ImageList, System.Windows.Forms.ImageList), GetColorSchemaEnum(), Me)
+                myFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, selectedCalculatedSet, CType(Me.ImageList, System.Windows.Forms.ImageList), Me.ColorSchema, Me)
                 Try
                     myFormCalculatedSet.LoadCalculatedSet(selectedCalculatedSet)
                     myFormCalculatedSet.ShowDialog(Me)
-                    If myFormCalculatedSet.ClickedSave Then
+                    If myFormCalculatedSet.DialogOk Then
                         mySetRes = True
                     End If
                 Finally
                     If Not myFormCalculatedSet Is Nothing Then myFormCalculatedSet.Dispose()
                 End Try
                 If mySetRes Then
-                    selectedSetHier.Update(selectedCalculatedSet)
+                    selectedSetHier.EditCalculatedSet(selectedCalculatedSet)
                     Me.OnMenuRefresh(Nothing, System.EventArgs.Empty)
                 End If
 

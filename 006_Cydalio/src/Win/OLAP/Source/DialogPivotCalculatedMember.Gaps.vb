@@ -34,6 +34,11 @@ Namespace Win.OLAP.Source
         ''' <summary>Opens the dialog on an existing member: its hierarchy, and its values in the controls.</summary>
         Public Sub New(ByVal MyCaller As Object, ByVal MyCalculatedMember As CalculatedMember, ByVal MyImageList16 As ImageList, ByVal myColorSchema As ColorSchemaEnum, ByVal MyCallerToolTip As Cydalio.Common.ISuperToolTip)
             Me.New(MyCaller, MyCalculatedMember.Hierarchy, MyImageList16, myColorSchema, MyCallerToolTip)
+            LoadCalculatedMember(MyCalculatedMember)
+        End Sub
+
+        ''' <summary>Takes the member to edit and shows its values in the controls (CubeObjectsSource's edit menu).</summary>
+        Public Sub LoadCalculatedMember(ByVal MyCalculatedMember As CalculatedMember)
             mvarCalculatedMember = MyCalculatedMember
             TextBoxMemberName.Text = MyCalculatedMember.Name
             If Not String.IsNullOrEmpty(MyCalculatedMember.ParentUniqueName) Then TextBoxParentMember.Text = MyCalculatedMember.ParentUniqueName

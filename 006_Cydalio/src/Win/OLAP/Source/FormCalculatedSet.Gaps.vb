@@ -26,6 +26,11 @@ Namespace Win.OLAP.Source
         ''' <summary>Opens the form on an existing set: its hierarchy, and its values in the controls.</summary>
         Public Sub New(ByVal MyCaller As Object, ByVal MyCalculatedSet As CalculatedSet, ByVal MyImageList16 As ImageList, ByVal myColorSchema As ColorSchemaEnum, ByRef MyISuperToolTip As Cydalio.Common.ISuperToolTip)
             Me.New(MyCaller, MyCalculatedSet.Heirarchy, MyImageList16, myColorSchema, MyISuperToolTip)
+            LoadCalculatedSet(MyCalculatedSet)
+        End Sub
+
+        ''' <summary>Takes the set to edit and shows its values in the controls (CubeObjectsSource's edit menu).</summary>
+        Public Sub LoadCalculatedSet(ByVal MyCalculatedSet As CalculatedSet)
             mvarCalculatedSet = MyCalculatedSet
             TextBoxMemberName.Text = MyCalculatedSet.Name
             MdxEditor.MdxCommand = MyCalculatedSet.Expression
