@@ -154,7 +154,7 @@ Partial Public Class DistributionExplorer
             MyInterface = MyForm.[GetType]().GetInterface(GetType(IDistributionAnalysisEvents).ToString())
             If Not (MyInterface Is Nothing) Then
                 If MyInterface.IsInterface Then
-                    CType(MyForm, IDistributionAnalysisEvents).DistributuionRun(MySender, e)
+                    CType(MyForm, IDistributionAnalysisEvents).OnDistributionRun(MySender, e)
                 End If
             End If
         End If
