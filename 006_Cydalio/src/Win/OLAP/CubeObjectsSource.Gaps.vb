@@ -6,6 +6,9 @@ Namespace Win.OLAP
     Partial Public Class CubeObjectsSource
 
         ' The popup menu is emptied before it is filled for the clicked object.
+        ''' <summary>Raised after the edit menus' dialog was confirmed (CubeObjectsSource.3).</summary>
+        Public Event ActionNode As EventHandler
+
         Protected Sub ClearPopupMenu()
             Me.PopupMenu.Items.Clear()
         End Sub
