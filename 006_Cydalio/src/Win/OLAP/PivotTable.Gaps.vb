@@ -131,5 +131,20 @@ Namespace Win.OLAP
             End Get
         End Property
 
+        ' The object behind the grid's selected cell, which 011's icon set and data bar menus hand
+        ' on: the engine's table (008) knows the measure of a cell; Nothing here.
+        Public Overridable ReadOnly Property SelectedObject() As Object
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        ' The selected cell stands for a measure (SelectedObject is a PivotMeasure).
+        Public ReadOnly Property HasSelectedPivotMeasure() As Boolean
+            Get
+                Return TypeOf Me.SelectedObject Is Cydalio.Olap.Data.PivotMeasure
+            End Get
+        End Property
+
     End Class
 End Namespace
