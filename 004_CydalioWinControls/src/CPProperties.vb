@@ -76,7 +76,7 @@ Public Enum SuperHeaderTypeEnum
     SHT_Olive
     SHT_OfficeXP
     SHT_Office2
-    ' The header types 011's explorer designers name; the ones with no case of their own draw no header.
+    ' The header types 011's explorer designers (and 006's DialogIsolateMembersMore) name; the ones with no case of their own draw no header.
     [Default]
     Gradient
     Office2007
@@ -84,6 +84,7 @@ Public Enum SuperHeaderTypeEnum
     RoundYellow
     ClearViewStyle
     TranslucentVertical
+    ButtonCaption
     None = SHT_None
 End Enum
 

@@ -1,0 +1,36 @@
+''' <summary>
+''' Settings that 006's DialogIsolateMembersMore designer sets on its smart panels, viewers, grouper
+''' and panel headers, kept as stored values: the panels lay out and paint with their own shares,
+''' offsets and header types (PanelPercent, ControlXOffset, SuperHeaderType).
+''' </summary>
+Partial Public Class SmartPanel
+    Public Property HeaderHeight As Integer
+    Public Property Resizable As Boolean
+    Public Property Scrollable As Boolean
+End Class
+
+Partial Public Class SmartPanelViewer
+    Public Property HeaderHeight As Integer
+    Public Property Resizable As Boolean
+End Class
+
+Partial Public Class SmartPanelGrouper
+    Public Property ShowSplitter As Boolean
+End Class
+
+Partial Public Class CPHeader
+    Public Property Description As String
+    Public Property ShowText As Boolean = True
+    Public Property Spacing As Integer
+    Public Property StretchImage As Boolean
+    Public Property Sunken As Boolean
+
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    ''' <summary>A header its designer adds to the form's component container, which disposes it.</summary>
+    Public Sub New(ByVal Container As System.ComponentModel.IContainer)
+        MyBase.New(Container)
+    End Sub
+End Class
