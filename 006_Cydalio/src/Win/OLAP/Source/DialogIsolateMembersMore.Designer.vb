@@ -72,65 +72,65 @@ Partial Class DialogIsolateMembersMore
         '
         Me.MainPanel.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.MainPanel.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.MainPanel.CustomMarginBottom = 0
-        Me.MainPanel.CustomMarginLeft = 0
-        Me.MainPanel.CustomMarginRight = 0
-        Me.MainPanel.CustomMarginTop = 0
+        Me.MainPanel.ControlBottomOffset = 0
+        Me.MainPanel.ControlLeftOffset = 0
+        Me.MainPanel.ControlRightOffset = 0
+        Me.MainPanel.ControlTopOffset = 0
         Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainPanel.DrawBorder = False
-        Me.MainPanel.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.MainPanel.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.MainPanel.Location = New System.Drawing.Point(0, 0)
         Me.MainPanel.Name = "MainPanel"
         Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
         Me.MainPanel.ShowSplitter = False
         Me.MainPanel.Size = New System.Drawing.Size(608, 414)
-        Me.MainPanel.SmartPanelViewers.Add(Me.SPVRows)
-        Me.MainPanel.SmartPanelViewers.Add(Me.SPVColumns)
-        Me.MainPanel.SmartPanelViewers.Add(Me.SPVFilters)
-        Me.MainPanel.SplitterWidth = 4
+        Me.MainPanel.SmartPanelGroups.Add(Me.SPVRows)
+        Me.MainPanel.SmartPanelGroups.Add(Me.SPVColumns)
+        Me.MainPanel.SmartPanelGroups.Add(Me.SPVFilters)
+        Me.MainPanel.SplitterbarSize = 4
         Me.MainPanel.TabIndex = 19
         '
         'SPVRows
         '
         Me.SPVRows.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPVRows.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPVRows.CustomMarginBottom = 0
-        Me.SPVRows.CustomMarginLeft = 0
-        Me.SPVRows.CustomMarginRight = 0
-        Me.SPVRows.CustomMarginTop = 0
+        Me.SPVRows.ControlBottomOffset = 0
+        Me.SPVRows.ControlLeftOffset = 0
+        Me.SPVRows.ControlRightOffset = 0
+        Me.SPVRows.ControlTopOffset = 0
         Me.SPVRows.DrawBorder = False
-        Me.SPVRows.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
-        Me.SPVRows.Guid = "_717718D-9AC1-4C57-ABAA-05CB29B5A49"
+        Me.SPVRows.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPVRows.ID = "_717718D-9AC1-4C57-ABAA-05CB29B5A49"
         Me.SPVRows.HeaderHeight = 0
         Me.SPVRows.Location = New System.Drawing.Point(0, 0)
         Me.SPVRows.Name = "SPVRows"
         Me.SPVRows.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
-        Me.SPVRows.Percent = New Decimal(New Integer() {3333, 0, 0, 131072})
+        Me.SPVRows.PanelPercent = New Decimal(New Integer() {3333, 0, 0, 131072})
         Me.SPVRows.Resizable = False
         Me.SPVRows.Size = New System.Drawing.Size(200, 414)
         Me.SPVRows.SmartPanelGrouper = Me.MainPanel
         Me.SPVRows.SmartPanels.Add(Me.SPRows)
-        Me.SPVRows.SplitterWidth = 4
+        Me.SPVRows.SplitterbarSize = 4
         Me.SPVRows.TabIndex = 0
         '
         'SPRows
         '
         Me.SPRows.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPRows.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPRows.CustomMarginBottom = 0
-        Me.SPRows.CustomMarginLeft = 0
-        Me.SPRows.CustomMarginRight = 0
-        Me.SPRows.CustomMarginTop = 0
-        Me.SPRows.DisplayHeaders.Add(Me.splitterRows)
+        Me.SPRows.ControlBottomOffset = 0
+        Me.SPRows.ControlLeftOffset = 0
+        Me.SPRows.ControlRightOffset = 0
+        Me.SPRows.ControlTopOffset = 0
+        Me.SPRows.CPHeaders.Add(Me.splitterRows)
         Me.SPRows.DrawBorder = False
-        Me.SPRows.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPRows.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPRows.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPRows.HasHeader = True
+        Me.SPRows.ShowHeaders = True
         Me.SPRows.HeaderHeight = 0
         Me.SPRows.Location = New System.Drawing.Point(0, 0)
         Me.SPRows.Name = "SPRows"
-        Me.SPRows.PanelGuid = "_6651FE0-85C6-4D2F-905D-94180F816F2"
-        Me.SPRows.Percent = New Decimal(New Integer() {100, 0, 0, 0})
+        Me.SPRows.PanelID = "_6651FE0-85C6-4D2F-905D-94180F816F2"
+        Me.SPRows.PanelPercent = New Decimal(New Integer() {100, 0, 0, 0})
         Me.SPRows.Resizable = True
         Me.SPRows.Scrollable = False
         Me.SPRows.Size = New System.Drawing.Size(200, 414)
@@ -139,9 +139,9 @@ Partial Class DialogIsolateMembersMore
         '
         'splitterRows
         '
-        Me.splitterRows.BackColor = System.Drawing.Color.Transparent
+        Me.splitterRows.BackColor1 = System.Drawing.Color.Transparent
         Me.splitterRows.BorderColor = System.Drawing.Color.Transparent
-        Me.splitterRows.Bounds = New System.Drawing.Rectangle(0, 0, 200, 21)
+        Me.splitterRows.DrawBounds = New System.Drawing.Rectangle(0, 0, 200, 21)
         Me.splitterRows.Description = ""
         Me.splitterRows.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.splitterRows.ForeColor = System.Drawing.SystemColors.ControlText
@@ -151,52 +151,52 @@ Partial Class DialogIsolateMembersMore
         Me.splitterRows.Spacing = 0
         Me.splitterRows.StretchImage = False
         Me.splitterRows.Sunken = False
-        Me.splitterRows.BorderTH = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
+        Me.splitterRows.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
         Me.splitterRows.Tag = Nothing
         Me.splitterRows.Text = "Rows"
-        Me.splitterRows.ToolTipText = ""
+        Me.splitterRows.ToolTip = ""
         '
         'SPVColumns
         '
         Me.SPVColumns.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPVColumns.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPVColumns.CustomMarginBottom = 0
-        Me.SPVColumns.CustomMarginLeft = 0
-        Me.SPVColumns.CustomMarginRight = 0
-        Me.SPVColumns.CustomMarginTop = 0
+        Me.SPVColumns.ControlBottomOffset = 0
+        Me.SPVColumns.ControlLeftOffset = 0
+        Me.SPVColumns.ControlRightOffset = 0
+        Me.SPVColumns.ControlTopOffset = 0
         Me.SPVColumns.DrawBorder = False
-        Me.SPVColumns.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
-        Me.SPVColumns.Guid = "_D7B0EE1-C364-46C7-B1B1-2861E718AA0"
+        Me.SPVColumns.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPVColumns.ID = "_D7B0EE1-C364-46C7-B1B1-2861E718AA0"
         Me.SPVColumns.HeaderHeight = 0
         Me.SPVColumns.Location = New System.Drawing.Point(204, 0)
         Me.SPVColumns.Name = "SPVColumns"
         Me.SPVColumns.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
-        Me.SPVColumns.Percent = New Decimal(New Integer() {3333, 0, 0, 131072})
+        Me.SPVColumns.PanelPercent = New Decimal(New Integer() {3333, 0, 0, 131072})
         Me.SPVColumns.Resizable = False
         Me.SPVColumns.Size = New System.Drawing.Size(200, 414)
         Me.SPVColumns.SmartPanelGrouper = Me.MainPanel
         Me.SPVColumns.SmartPanels.Add(Me.SPColumns)
-        Me.SPVColumns.SplitterWidth = 4
+        Me.SPVColumns.SplitterbarSize = 4
         Me.SPVColumns.TabIndex = 2
         '
         'SPColumns
         '
         Me.SPColumns.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPColumns.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPColumns.CustomMarginBottom = 0
-        Me.SPColumns.CustomMarginLeft = 0
-        Me.SPColumns.CustomMarginRight = 0
-        Me.SPColumns.CustomMarginTop = 0
-        Me.SPColumns.DisplayHeaders.Add(Me.splitterCol)
+        Me.SPColumns.ControlBottomOffset = 0
+        Me.SPColumns.ControlLeftOffset = 0
+        Me.SPColumns.ControlRightOffset = 0
+        Me.SPColumns.ControlTopOffset = 0
+        Me.SPColumns.CPHeaders.Add(Me.splitterCol)
         Me.SPColumns.DrawBorder = False
-        Me.SPColumns.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPColumns.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPColumns.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPColumns.HasHeader = True
+        Me.SPColumns.ShowHeaders = True
         Me.SPColumns.HeaderHeight = 0
         Me.SPColumns.Location = New System.Drawing.Point(0, 0)
         Me.SPColumns.Name = "SPColumns"
-        Me.SPColumns.PanelGuid = "_6164663-49EE-455F-8C5D-B3BDE64662B"
-        Me.SPColumns.Percent = New Decimal(New Integer() {100, 0, 0, 0})
+        Me.SPColumns.PanelID = "_6164663-49EE-455F-8C5D-B3BDE64662B"
+        Me.SPColumns.PanelPercent = New Decimal(New Integer() {100, 0, 0, 0})
         Me.SPColumns.Resizable = True
         Me.SPColumns.Scrollable = False
         Me.SPColumns.Size = New System.Drawing.Size(200, 414)
@@ -205,9 +205,9 @@ Partial Class DialogIsolateMembersMore
         '
         'splitterCol
         '
-        Me.splitterCol.BackColor = System.Drawing.Color.Transparent
+        Me.splitterCol.BackColor1 = System.Drawing.Color.Transparent
         Me.splitterCol.BorderColor = System.Drawing.Color.Transparent
-        Me.splitterCol.Bounds = New System.Drawing.Rectangle(0, 0, 200, 21)
+        Me.splitterCol.DrawBounds = New System.Drawing.Rectangle(0, 0, 200, 21)
         Me.splitterCol.Description = ""
         Me.splitterCol.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.splitterCol.ForeColor = System.Drawing.SystemColors.ControlText
@@ -217,52 +217,52 @@ Partial Class DialogIsolateMembersMore
         Me.splitterCol.Spacing = 0
         Me.splitterCol.StretchImage = False
         Me.splitterCol.Sunken = False
-        Me.splitterCol.BorderTH = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
+        Me.splitterCol.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
         Me.splitterCol.Tag = Nothing
         Me.splitterCol.Text = "Columns"
-        Me.splitterCol.ToolTipText = ""
+        Me.splitterCol.ToolTip = ""
         '
         'SPVFilters
         '
         Me.SPVFilters.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPVFilters.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPVFilters.CustomMarginBottom = 0
-        Me.SPVFilters.CustomMarginLeft = 0
-        Me.SPVFilters.CustomMarginRight = 0
-        Me.SPVFilters.CustomMarginTop = 0
+        Me.SPVFilters.ControlBottomOffset = 0
+        Me.SPVFilters.ControlLeftOffset = 0
+        Me.SPVFilters.ControlRightOffset = 0
+        Me.SPVFilters.ControlTopOffset = 0
         Me.SPVFilters.DrawBorder = False
-        Me.SPVFilters.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
-        Me.SPVFilters.Guid = "_1B1F01D-8CA7-4ACB-A936-D7860B0442D"
+        Me.SPVFilters.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPVFilters.ID = "_1B1F01D-8CA7-4ACB-A936-D7860B0442D"
         Me.SPVFilters.HeaderHeight = 0
         Me.SPVFilters.Location = New System.Drawing.Point(408, 0)
         Me.SPVFilters.Name = "SPVFilters"
         Me.SPVFilters.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
-        Me.SPVFilters.Percent = New Decimal(New Integer() {3333, 0, 0, 131072})
+        Me.SPVFilters.PanelPercent = New Decimal(New Integer() {3333, 0, 0, 131072})
         Me.SPVFilters.Resizable = False
         Me.SPVFilters.Size = New System.Drawing.Size(200, 414)
         Me.SPVFilters.SmartPanelGrouper = Me.MainPanel
         Me.SPVFilters.SmartPanels.Add(Me.SPFilters)
-        Me.SPVFilters.SplitterWidth = 4
+        Me.SPVFilters.SplitterbarSize = 4
         Me.SPVFilters.TabIndex = 4
         '
         'SPFilters
         '
         Me.SPFilters.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPFilters.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Desert
-        Me.SPFilters.CustomMarginBottom = 0
-        Me.SPFilters.CustomMarginLeft = 0
-        Me.SPFilters.CustomMarginRight = 0
-        Me.SPFilters.CustomMarginTop = 0
-        Me.SPFilters.DisplayHeaders.Add(Me.splitterFilters)
+        Me.SPFilters.ControlBottomOffset = 0
+        Me.SPFilters.ControlLeftOffset = 0
+        Me.SPFilters.ControlRightOffset = 0
+        Me.SPFilters.ControlTopOffset = 0
+        Me.SPFilters.CPHeaders.Add(Me.splitterFilters)
         Me.SPFilters.DrawBorder = False
-        Me.SPFilters.BorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPFilters.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPFilters.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPFilters.HasHeader = True
+        Me.SPFilters.ShowHeaders = True
         Me.SPFilters.HeaderHeight = 0
         Me.SPFilters.Location = New System.Drawing.Point(0, 0)
         Me.SPFilters.Name = "SPFilters"
-        Me.SPFilters.PanelGuid = "_05AEB6B-FC41-4159-A684-804389E7A24"
-        Me.SPFilters.Percent = New Decimal(New Integer() {100, 0, 0, 0})
+        Me.SPFilters.PanelID = "_05AEB6B-FC41-4159-A684-804389E7A24"
+        Me.SPFilters.PanelPercent = New Decimal(New Integer() {100, 0, 0, 0})
         Me.SPFilters.Resizable = True
         Me.SPFilters.Scrollable = False
         Me.SPFilters.Size = New System.Drawing.Size(200, 414)
@@ -271,9 +271,9 @@ Partial Class DialogIsolateMembersMore
         '
         'splitterFilters
         '
-        Me.splitterFilters.BackColor = System.Drawing.Color.Transparent
+        Me.splitterFilters.BackColor1 = System.Drawing.Color.Transparent
         Me.splitterFilters.BorderColor = System.Drawing.Color.Transparent
-        Me.splitterFilters.Bounds = New System.Drawing.Rectangle(0, 0, 200, 21)
+        Me.splitterFilters.DrawBounds = New System.Drawing.Rectangle(0, 0, 200, 21)
         Me.splitterFilters.Description = ""
         Me.splitterFilters.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.splitterFilters.ForeColor = System.Drawing.SystemColors.ControlText
@@ -283,10 +283,10 @@ Partial Class DialogIsolateMembersMore
         Me.splitterFilters.Spacing = 0
         Me.splitterFilters.StretchImage = False
         Me.splitterFilters.Sunken = False
-        Me.splitterFilters.BorderTH = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
+        Me.splitterFilters.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ButtonCaption
         Me.splitterFilters.Tag = Nothing
         Me.splitterFilters.Text = "Filters"
-        Me.splitterFilters.ToolTipText = ""
+        Me.splitterFilters.ToolTip = ""
         '
         'tvRowMembers
         '
