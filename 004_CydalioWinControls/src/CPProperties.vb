@@ -86,6 +86,7 @@ Public Enum SuperHeaderTypeEnum
     TranslucentVertical
     ButtonCaption
     None = SHT_None
+    XP = SHT_OfficeXP
 End Enum
 
 #End Region

@@ -2,7 +2,7 @@ Imports Cydalio.Common.Constants
 
 ''' <summary>
 ''' Appearance settings that the dialogs' designers set on the tab control (006's
-''' DialogPivotCalculatedMember, FormNamedSet, FormCalculatedSet). ShowTabs shows or hides the tab strip (HideTabs); the
+''' DialogPivotCalculatedMember, FormNamedSet, FormCalculatedSet, DialogDesignHierarchy). ShowTabs shows or hides the tab strip (HideTabs); the
 ''' control keeps the others as stored values, its painting using its own colours and look (TabLook,
 ''' SuperHeaderType, CPColorSchema).
 ''' </summary>
@@ -41,6 +41,9 @@ Partial Public Class CPTabControl
     Public Property RoundedCorners As Boolean
     Public Property ScrollButtons As Boolean
     Public Property ShowHeader As Boolean
+    Public Property DrawGradient As Boolean
+    Public Property FlatLook As Boolean
+    Public Property TabForeColor As Color
 
     Public Property ShowTabs As Boolean
         Get

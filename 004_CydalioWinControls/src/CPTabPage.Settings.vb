@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Settings that the dialogs' designers set on a tab page (006's DialogPivotCalculatedMember,
-''' FormNamedSet, FormCalculatedSet),
+''' FormNamedSet, FormCalculatedSet, DialogDesignHierarchy),
 ''' kept as stored values: the tab control lays out and paints the header itself.
 ''' </summary>
 Partial Public Class CPTabPage
@@ -13,5 +13,8 @@ Partial Public Class CPTabPage
     Public Property SuperToolTip As Object
     Public Property BackColorBegin As Color
     Public Property BackColorEnd As Color
+    Public Property CaptionColor As Color
+    Public Property CloseImage As Image
+    Public Property SmartBorder3D As Object
 
 End Class

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings that 006's DialogIsolateMembersMore designer sets on its smart panels, viewers, grouper
+''' Settings that 006's DialogIsolateMembersMore and DialogDesignHierarchy designers set on its smart panels, viewers, grouper
 ''' and panel headers, kept as stored values: the panels lay out and paint with their own shares,
 ''' offsets and header types (PanelPercent, ControlXOffset, SuperHeaderType).
 ''' </summary>
@@ -7,6 +7,13 @@ Partial Public Class SmartPanel
     Public Property HeaderHeight As Integer
     Public Property Resizable As Boolean
     Public Property Scrollable As Boolean
+    Public Property CornerRadius As Integer
+    Public Property DrawGradient As Boolean
+    Public Property EdgeColor As Color
+    Public Property Indent As Integer
+    Public Property PanelCaption As String
+    Public Property ShowCaption As Boolean
+    Public Property SmartBorder3D As Object
 End Class
 
 Partial Public Class SmartPanelViewer
@@ -24,6 +31,13 @@ Partial Public Class CPHeader
     Public Property Spacing As Integer
     Public Property StretchImage As Boolean
     Public Property Sunken As Boolean
+    Public Property GlyphImage As Image
+    Public Property HeaderBackImage As Image
+    Public Property HeaderBorder As Boolean
+    Public Property HeaderCornerRadius As Integer
+    Public Property HeaderCustomDraw As Boolean
+    Public Property HeaderDashedBorder As Boolean
+    Public Property SmartBorder3D As Object
 
     Public Sub New()
         MyBase.New()

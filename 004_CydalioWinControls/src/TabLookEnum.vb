@@ -18,6 +18,7 @@ Public Enum TabLookEnum
     Gradient
     Plain
     [Default] = tbaStandard
+    OutlookStyle = tbaOutlookBar
 End Enum
 
 #End Region
