@@ -247,10 +247,10 @@ Partial Class DialogDesignHierarchy
         Me.TabCubeObjects.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.TabCubeObjects.BorderVisible = True
         Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.DarkColor
-        Me.TabCubeObjects.ContentMarginBottom = 0
-        Me.TabCubeObjects.ContentMarginLeft = 0
-        Me.TabCubeObjects.ContentMarginRight = 0
-        Me.TabCubeObjects.ContentMarginTop = 0
+        Me.TabCubeObjects.ControlBottomOffset = 0
+        Me.TabCubeObjects.ControlLeftOffset = 0
+        Me.TabCubeObjects.ControlRightOffset = 0
+        Me.TabCubeObjects.ControlTopOffset = 0
         Me.TabCubeObjects.Controls.Add(Me.PageSimple)
         Me.TabCubeObjects.Controls.Add(Me.PageAdvance)
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
@@ -268,11 +268,11 @@ Partial Class DialogDesignHierarchy
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.RoundedTabs = False
         Me.TabCubeObjects.ScrollButtons = True
-        Me.TabCubeObjects.Selected = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageSimple
+        Me.TabCubeObjects.SelectedPageIndex = 0
+        Me.TabCubeObjects.SelectedTabPage = Me.PageSimple
         Me.TabCubeObjects.ShowTabs = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 447)
-        Me.TabCubeObjects.Style = Cydalio.Win.Controls.SuperHeaderTypeEnum.XP
+        Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.XP
         Me.TabCubeObjects.TabBackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(242, Byte), Integer))
         Me.TabCubeObjects.TabBorderColor = System.Drawing.Color.White
         Me.TabCubeObjects.TabForeColor = System.Drawing.Color.Black
@@ -289,7 +289,7 @@ Partial Class DialogDesignHierarchy
         Me.PageAdvance.CaptionColor = System.Drawing.Color.Empty
         Me.PageAdvance.CloseImage = Nothing
         Me.PageAdvance.Controls.Add(Me.tvAvailableLevels)
-        Me.PageAdvance.HeaderBounds = New System.Drawing.Rectangle(1, 423, 195, 23)
+        Me.PageAdvance.HeaderRectangle = New System.Drawing.Rectangle(1, 423, 195, 23)
         Me.PageAdvance.Icon = Nothing
         Me.PageAdvance.Image = Nothing
         Me.PageAdvance.Location = New System.Drawing.Point(0, 0)
@@ -299,7 +299,7 @@ Partial Class DialogDesignHierarchy
         Me.PageAdvance.SmartBorder3D = Nothing
         Me.PageAdvance.TabIndex = 0
         Me.PageAdvance.Text = "Advance (Levels)"
-        Me.PageAdvance.ToolTipText = ""
+        Me.PageAdvance.ToolTip = ""
         '
         'tvAvailableLevels
         '
@@ -318,7 +318,7 @@ Partial Class DialogDesignHierarchy
         Me.PageSimple.CaptionColor = System.Drawing.Color.Empty
         Me.PageSimple.CloseImage = Nothing
         Me.PageSimple.Controls.Add(Me.tvAvailableMembers)
-        Me.PageSimple.HeaderBounds = New System.Drawing.Rectangle(1, 1, 195, 23)
+        Me.PageSimple.HeaderRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
         Me.PageSimple.Icon = Nothing
         Me.PageSimple.Image = Nothing
         Me.PageSimple.Location = New System.Drawing.Point(0, 0)
@@ -328,7 +328,7 @@ Partial Class DialogDesignHierarchy
         Me.PageSimple.SmartBorder3D = Nothing
         Me.PageSimple.TabIndex = 1
         Me.PageSimple.Text = "Simple (Members)"
-        Me.PageSimple.ToolTipText = ""
+        Me.PageSimple.ToolTip = ""
         '
         'tvAvailableMembers
         '
@@ -346,23 +346,23 @@ Partial Class DialogDesignHierarchy
         '
         Me.SPSelectedMembers.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPSelectedMembers.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.DarkColor
-        Me.SPSelectedMembers.ContentMarginLeft = 0
-        Me.SPSelectedMembers.ContentMarginRight = 0
-        Me.SPSelectedMembers.ContentMarginTop = 0
+        Me.SPSelectedMembers.ControlLeftOffset = 0
+        Me.SPSelectedMembers.ControlRightOffset = 0
+        Me.SPSelectedMembers.ControlTopOffset = 0
         Me.SPSelectedMembers.Controls.Add(Me.lvSelectedMembers)
         Me.SPSelectedMembers.CornerRadius = 0
-        Me.SPSelectedMembers.CustomHeaders.Add(Me.CpHeader1)
+        Me.SPSelectedMembers.CPHeaders.Add(Me.CpHeader1)
         Me.SPSelectedMembers.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPSelectedMembers.DrawGradient = False
         Me.SPSelectedMembers.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPSelectedMembers.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPSelectedMembers.HeaderVisible = True
+        Me.SPSelectedMembers.ShowHeaders = True
         Me.SPSelectedMembers.Indent = 0
         Me.SPSelectedMembers.Location = New System.Drawing.Point(200, 24)
         Me.SPSelectedMembers.Name = "SPSelectedMembers"
         Me.SPSelectedMembers.PanelCaption = ""
         Me.SPSelectedMembers.PanelId = "_D626444-E1A2-42B1-91D2-89B3A578243"
-        Me.SPSelectedMembers.Percent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPSelectedMembers.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPSelectedMembers.Resizable = True
         Me.SPSelectedMembers.ShowCaption = False
         Me.SPSelectedMembers.Size = New System.Drawing.Size(442, 472)
@@ -392,9 +392,9 @@ Partial Class DialogDesignHierarchy
         '
         'CpHeader1
         '
-        Me.CpHeader1.BackColor = System.Drawing.Color.Empty
+        Me.CpHeader1.BackColor1 = System.Drawing.Color.Empty
         Me.CpHeader1.BorderColor = System.Drawing.Color.Empty
-        Me.CpHeader1.Bounds = New System.Drawing.Rectangle(0, 0, 442, 21)
+        Me.CpHeader1.DrawBounds = New System.Drawing.Rectangle(0, 0, 442, 21)
         Me.CpHeader1.Description = ""
         Me.CpHeader1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.CpHeader1.ForeColor = System.Drawing.SystemColors.ControlText
@@ -404,10 +404,10 @@ Partial Class DialogDesignHierarchy
         Me.CpHeader1.HeaderCornerRadius = 5
         Me.CpHeader1.HeaderCustomDraw = False
         Me.CpHeader1.HeaderDashedBorder = False
-        Me.CpHeader1.HeaderDesign = Cydalio.Win.Controls.SuperHeaderTypeEnum.Office2007
+        Me.CpHeader1.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Office2007
         Me.CpHeader1.SmartBorder3D = Nothing
         Me.CpHeader1.Text = "Selected members"
-        Me.CpHeader1.ToolTipText = ""
+        Me.CpHeader1.ToolTip = ""
         '
         'DialogDesignHierarchy
         '
