@@ -67,9 +67,9 @@ Partial Public Class DialogDesignHierarchy
                     End If
 
                     ' A member with no level, or one on the top level, gets no items at all.
-                    If ParentLevel IsNot Nothing AndAlso ParentLevel.ParentLevel IsNot Nothing Then
+                    If ParentLevel IsNot Nothing AndAlso Parent.ParentLevel IsNot Nothing Then
 
-                        ParentLevel = CType(ParentLevel.ParentLevel, Level)
+                        ParentLevel = CType(Parent.ParentLevel, Level)
                         If ParentLevel Is Nothing Then Exit Sub
 
                         ' Prev and next are offered only when the level above holds more than one
@@ -110,7 +110,7 @@ Partial Public Class DialogDesignHierarchy
                         ' With levels Year > Quarter > Month, a Month member lists only Year. A
                         ' Quarter member lists nothing, so the inner set function and search items
                         ' are not added either.
-                        ParentLevel = CType(ParentLevel.ParentLevel, Level)
+                        ParentLevel = CType(Parent.ParentLevel, Level)
                         Do While ParentLevel IsNot Nothing
                             If mnuParent Is Nothing Then
                                 mnuParent = New ToolStripMenuItem("Descendants")
@@ -123,8 +123,8 @@ Partial Public Class DialogDesignHierarchy
                             mnuParent.DropDownItems.Add(mnuChild)
 
                             ' The walk ends after the top level, whose ParentLevel is Nothing.
-                            If ParentLevel.ParentLevel IsNot Nothing Then
-                                ParentLevel = CType(ParentLevel.ParentLevel, Level)
+                            If Parent.ParentLevel IsNot Nothing Then
+                                ParentLevel = CType(Parent.ParentLevel, Level)
                             Else
                                 ParentLevel = Nothing
                             End If
@@ -171,9 +171,9 @@ Partial Public Class DialogDesignHierarchy
                         SelectedMemberParentLevel = CType(MyMember.Level, Level)
                     End If
 
-                    If SelectedMemberParentLevel IsNot Nothing AndAlso SelectedMemberParentLevel.ParentLevel IsNot Nothing Then
+                    If SelectedMemberParentLevel IsNot Nothing AndAlso SelectedMemberParentLevel.Parent IsNot Nothing Then
 
-                        SelectedMemberParentLevel = CType(SelectedMemberParentLevel.ParentLevel, Level)
+                        SelectedMemberParentLevel = CType(SelectedMemberParentLevel.Parent, Level)
 
                         ' Prev and next are offered only when the level above holds more than one
                         ' member.
@@ -223,8 +223,8 @@ Partial Public Class DialogDesignHierarchy
                             mnuSelectedMember.Tag = New CVMember(MyMember, SelectedMemberParentLevel)
                             mnuParentMember.DropDownItems.Add(mnuSelectedMember)
 
-                            If SelectedMemberParentLevel.ParentLevel IsNot Nothing Then
-                                SelectedMemberParentLevel = CType(SelectedMemberParentLevel.ParentLevel, Level)
+                            If SelectedMemberParentLevel.Parent IsNot Nothing Then
+                                SelectedMemberParentLevel = CType(SelectedMemberParentLevel.Parent, Level)
                             Else
                                 SelectedMemberParentLevel = Nothing
                             End If
@@ -278,9 +278,9 @@ Partial Public Class DialogDesignHierarchy
                     ' items.
                     If Not MyRangeMember.IsValid Then Exit Sub
                     If MyRangeMember.Level Is Nothing Then Exit Sub
-                    If MyRangeMember.Level.ParentLevel Is Nothing Then Exit Sub
+                    If MyRangeMember.Level.Parent Is Nothing Then Exit Sub
 
-                    MyLevel = CType(MyRangeMember.Level.ParentLevel, Level)
+                    MyLevel = CType(MyRangeMember.Level.Parent, Level)
 
                     If MyLevel IsNot Nothing Then
 
@@ -306,8 +306,8 @@ Partial Public Class DialogDesignHierarchy
                             mnuRangeChild.Tag = New CVMember(MyMember, MyLevel)
                             mnuRanges.DropDownItems.Add(mnuRangeChild)
 
-                            If MyLevel.ParentLevel IsNot Nothing Then
-                                MyLevel = CType(MyLevel.ParentLevel, Level)
+                            If MyLevel.Parent IsNot Nothing Then
+                                MyLevel = CType(MyLevel.Parent, Level)
                             Else
                                 MyLevel = Nothing
                             End If

@@ -61,7 +61,7 @@ Namespace Win.OLAP.Source
                 Case clickedMenu.Tag.GetType Is GetType(Global.Cydalio.Connectors.Olap.Hierarchy)
                     selectedHierarchy = CType(clickedMenu.Tag, Global.Cydalio.Connectors.Olap.Hierarchy)
                     hierarchyMember = New Global.Cydalio.Connectors.Olap.CVMember(selectedHierarchy)
-                    hierarchyMember.FunctionType = myParserFunctionType.FunctionType
+                    hierarchyMember.FunctionType = myParserFunctionType.Type
                     hierarchyMember.MemberOption = MemberOption.Function
 
                     ' An entry that was removed from the list still has a reference but no
@@ -71,13 +71,13 @@ Namespace Win.OLAP.Source
                         mvarSelectedListMember.ImageIndex = 87
                         ' Entry text is the unique name, a comma, then the function name, for
                         ' example "[Time].[Year],Top Count".
-                        mvarSelectedListMember.Text = hierarchyMember.UniqueName & "," & myParserFunctionType.Name
+                        mvarSelectedListMember.Text = hierarchyMember.UniqueName & "," & myParserFunctionType.FunctionName
                         mvarSelectedListMember.Tag = hierarchyMember
                         mvarSelectedListMember.Selected = True
                     Else
                         HierarchyListMember = New ListViewItem
                         HierarchyListMember.ImageIndex = 58
-                        HierarchyListMember.Text = selectedHierarchy.UniqueName & "," & myParserFunctionType.Name
+                        HierarchyListMember.Text = selectedHierarchy.UniqueName & "," & myParserFunctionType.FunctionName
                         HierarchyListMember.Tag = hierarchyMember
                         HierarchyListMember.Selected = True
                         Me.lvSelectedMembers.Items.Add(HierarchyListMember)
@@ -86,12 +86,12 @@ Namespace Win.OLAP.Source
                 Case clickedMenu.Tag.GetType Is GetType(Global.Cydalio.Connectors.Olap.Level)
                     level = CType(clickedMenu.Tag, Global.Cydalio.Connectors.Olap.Level)
                     levelMember = New Global.Cydalio.Connectors.Olap.CVMember(level)
-                    levelMember.FunctionType = myParserFunctionType.FunctionType
+                    levelMember.FunctionType = myParserFunctionType.Type
                     levelMember.MemberOption = MemberOption.Function
 
                     If mvarSelectedListMember IsNot Nothing AndAlso mvarSelectedListMember.ListView IsNot Nothing Then
                         mvarSelectedListMember.ImageIndex = 87
-                        mvarSelectedListMember.Text = levelMember.UniqueName & "," & myParserFunctionType.Name
+                        mvarSelectedListMember.Text = levelMember.UniqueName & "," & myParserFunctionType.FunctionName
                         mvarSelectedListMember.Tag = levelMember
                         mvarSelectedListMember.Selected = True
                     Else
@@ -99,7 +99,7 @@ Namespace Win.OLAP.Source
                         ' The image index is the numeric LevelType value, so the image list needs
                         ' an image at each LevelType value used.
                         LevelListMember.ImageIndex = CInt(level.LevelType)
-                        LevelListMember.Text = level.UniqueName & "," & myParserFunctionType.Name
+                        LevelListMember.Text = level.UniqueName & "," & myParserFunctionType.FunctionName
                         LevelListMember.Tag = levelMember
                         LevelListMember.Selected = True
                         Me.lvSelectedMembers.Items.Add(LevelListMember)
@@ -109,18 +109,18 @@ Namespace Win.OLAP.Source
                     member = CType(clickedMenu.Tag, Global.Cydalio.Connectors.Olap.Member)
                     cvMember = New Global.Cydalio.Connectors.Olap.CVMember(member, MemberOption.None)
                     cvMember.Expression = member.UniqueName
-                    cvMember.FunctionType = myParserFunctionType.FunctionType
+                    cvMember.FunctionType = myParserFunctionType.Type
                     cvMember.MemberOption = MemberOption.Function
 
                     If mvarSelectedListMember IsNot Nothing AndAlso mvarSelectedListMember.ListView IsNot Nothing Then
                         mvarSelectedListMember.ImageIndex = 87
-                        mvarSelectedListMember.Text = cvMember.UniqueName & "," & myParserFunctionType.Name
+                        mvarSelectedListMember.Text = cvMember.UniqueName & "," & myParserFunctionType.FunctionName
                         mvarSelectedListMember.Tag = cvMember
                         mvarSelectedListMember.Selected = True
                     Else
                         MemberListMember = New ListViewItem
                         MemberListMember.ImageIndex = 87
-                        MemberListMember.Text = cvMember.UniqueName & "," & myParserFunctionType.Name
+                        MemberListMember.Text = cvMember.UniqueName & "," & myParserFunctionType.FunctionName
                         MemberListMember.Tag = cvMember
                         MemberListMember.Selected = True
                         Me.lvSelectedMembers.Items.Add(MemberListMember)
@@ -130,18 +130,18 @@ Namespace Win.OLAP.Source
                     cvRange = CType(clickedMenu.Tag, Global.Cydalio.Connectors.Olap.CVRangeMember)
                     rangeMember = New Global.Cydalio.Connectors.Olap.CVMember(cvRange, MemberOption.None)
                     rangeMember.Expression = cvRange.Expression
-                    rangeMember.FunctionType = myParserFunctionType.FunctionType
+                    rangeMember.FunctionType = myParserFunctionType.Type
                     rangeMember.MemberOption = MemberOption.Function
 
                     If mvarSelectedListMember IsNot Nothing AndAlso mvarSelectedListMember.ListView IsNot Nothing Then
                         mvarSelectedListMember.ImageIndex = 87
-                        mvarSelectedListMember.Text = rangeMember.UniqueName & "," & myParserFunctionType.Name
+                        mvarSelectedListMember.Text = rangeMember.UniqueName & "," & myParserFunctionType.FunctionName
                         mvarSelectedListMember.Tag = rangeMember
                         mvarSelectedListMember.Selected = True
                     Else
                         RangeListMember = New ListViewItem
                         RangeListMember.ImageIndex = 87
-                        RangeListMember.Text = rangeMember.UniqueName & "," & myParserFunctionType.Name
+                        RangeListMember.Text = rangeMember.UniqueName & "," & myParserFunctionType.FunctionName
                         RangeListMember.Tag = rangeMember
                         RangeListMember.Selected = True
                         Me.lvSelectedMembers.Items.Add(RangeListMember)
@@ -157,9 +157,9 @@ Namespace Win.OLAP.Source
                     If mvarSelectedListMember IsNot Nothing AndAlso mvarSelectedListMember.ListView IsNot Nothing Then
                         ' The object from the menu Tag is changed in place and then stored in the
                         ' list entry, so both refer to the same instance.
-                        selectedCVMember.InnerFunction = myParserFunctionType.FunctionType
+                        selectedCVMember.InnerFunction = myParserFunctionType.Type
                         mvarSelectedListMember.ImageIndex = 87
-                        mvarSelectedListMember.Text = selectedCVMember.UniqueName & "," & myParserFunctionType.Name
+                        mvarSelectedListMember.Text = selectedCVMember.UniqueName & "," & myParserFunctionType.FunctionName
                         mvarSelectedListMember.Tag = selectedCVMember
                         mvarSelectedListMember.Selected = True
                     End If

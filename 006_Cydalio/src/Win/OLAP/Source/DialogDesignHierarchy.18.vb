@@ -65,13 +65,13 @@ Namespace Win.OLAP.Source
                 If mnuItem.OwnerItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy) Then
                     MyHierarchy = DirectCast(mnuItem.OwnerItem.Tag, Cydalio.Connectors.Olap.Hierarchy)
                     newMember = New CVMember(MyHierarchy)
-                    newMember.FunctionName = ListFunctions.Name
+                    newMember.FunctionName = ListFunctions.FunctionName
                     newMember.options = MemberOption.All
                     newHier4 = New ListViewItem
                     newHier4.ImageIndex = 58
                     ' The entry text comes from the unique name and the function expression,
                     ' formatted by FormatFunction.
-                    newHier4.Text = UtilsParser.FormatFunction(MyHierarchy.UniqueName, ",", ListFunctions.Expression)
+                    newHier4.Text = UtilsParser.FormatFunction(MyHierarchy.UniqueName, ",", ListFunctions.FunctionExpression)
                     newHier4.Tag = newMember
                     newHier4.Selected = True
                     Me.listMembers.Members.Add(newHier4)
@@ -80,13 +80,13 @@ Namespace Win.OLAP.Source
                 If mnuItem.OwnerItem.Tag.GetType() Is GetType(Level) Then
                     DimenLevel = DirectCast(mnuItem.OwnerItem.Tag, Level)
                     levelMember = New CVMember(DimenLevel)
-                    levelMember.FunctionName = ListFunctions.Name
+                    levelMember.FunctionName = ListFunctions.FunctionName
                     levelMember.options = MemberOption.All
                     minilist4 = New ListViewItem
                     ' The icon index is the numeric LevelType value, so the image list order must
                     ' follow that enumeration.
                     minilist4.ImageIndex = CInt(DimenLevel.LevelType)
-                    minilist4.Text = UtilsParser.FormatFunction(DimenLevel.UniqueName, ",", ListFunctions.Expression)
+                    minilist4.Text = UtilsParser.FormatFunction(DimenLevel.UniqueName, ",", ListFunctions.FunctionExpression)
                     minilist4.Tag = levelMember
                     minilist4.Selected = True
                     Me.listMembers.Members.Add(minilist4)
@@ -96,13 +96,13 @@ Namespace Win.OLAP.Source
                     memberItem = DirectCast(mnuItem.OwnerItem.Tag, Member)
                     newMember2 = New CVMember(memberItem, MemberOption.ZeroValue)
                     newMember2.Level = memberItem.Level
-                    newMember2.FunctionName = ListFunctions.Name
+                    newMember2.FunctionName = ListFunctions.FunctionName
                     ' Whatever option the constructor received, the entry ends up with
                     ' MemberOption.All.
                     newMember2.options = MemberOption.All
                     minilist = New ListViewItem
                     minilist.ImageIndex = 87
-                    minilist.Text = UtilsParser.FormatFunction(newMember2.UniqueName, ",", ListFunctions.Expression)
+                    minilist.Text = UtilsParser.FormatFunction(newMember2.UniqueName, ",", ListFunctions.FunctionExpression)
                     minilist.Tag = newMember2
                     minilist.Selected = True
                     Me.listMembers.Members.Add(minilist)
@@ -112,20 +112,20 @@ Namespace Win.OLAP.Source
                     rangemember = DirectCast(mnuItem.OwnerItem.Tag, CVRangeMember)
                     rangeCVMember = New CVMember(rangemember, MemberOption.ZeroValue)
                     rangeCVMember.Level = rangemember.Level
-                    rangeCVMember.FunctionName = ListFunctions.Name
+                    rangeCVMember.FunctionName = ListFunctions.FunctionName
                     rangeCVMember.options = MemberOption.All
                     ' The remembered entry is reused only while it still belongs to a list view.
                     ' If it was removed from the list, a new entry is added instead.
                     If Me.mvarSelectedListMember IsNot Nothing AndAlso _
                        Me.mvarSelectedListMember.ListView IsNot Nothing Then
                         Me.mvarSelectedListMember.ImageIndex = 87
-                        Me.mvarSelectedListMember.Text = UtilsParser.FormatFunction(rangeCVMember.UniqueName, ",", ListFunctions.Expression)
+                        Me.mvarSelectedListMember.Text = UtilsParser.FormatFunction(rangeCVMember.UniqueName, ",", ListFunctions.FunctionExpression)
                         Me.mvarSelectedListMember.Tag = rangeCVMember
                         Me.mvarSelectedListMember.Selected = True
                     Else
                         minilist3 = New ListViewItem
                         minilist3.ImageIndex = 87
-                        minilist3.Text = UtilsParser.FormatFunction(rangeCVMember.UniqueName, ",", ListFunctions.Expression)
+                        minilist3.Text = UtilsParser.FormatFunction(rangeCVMember.UniqueName, ",", ListFunctions.FunctionExpression)
                         minilist3.Tag = rangeCVMember
                         minilist3.Selected = True
                         Me.listMembers.Members.Add(minilist3)
@@ -138,9 +138,9 @@ Namespace Win.OLAP.Source
                     selectedMember = DirectCast(mnuItem.OwnerItem.Tag, CVMember)
                     If Me.mvarSelectedListMember IsNot Nothing AndAlso _
                        Me.mvarSelectedListMember.ListView IsNot Nothing Then
-                        selectedMember.ApplyFunction(ListFunctions.Name)
+                        selectedMember.ApplyFunction(ListFunctions.FunctionName)
                         Me.mvarSelectedListMember.ImageIndex = 87
-                        Me.mvarSelectedListMember.Text = UtilsParser.FormatFunction(selectedMember.UniqueName, ",", ListFunctions.Expression)
+                        Me.mvarSelectedListMember.Text = UtilsParser.FormatFunction(selectedMember.UniqueName, ",", ListFunctions.FunctionExpression)
                         ' The tag's own CVMember becomes the entry's Tag rather than a new
                         ' instance.
                         Me.mvarSelectedListMember.Tag = selectedMember

@@ -126,7 +126,7 @@ Partial Class DialogDesignHierarchy
                     Return
                 End If
 
-                If MyMember.Level.ChildLevel Is Nothing Then
+                If MyMember.Level.Next Is Nothing Then
                     Return
                 End If
 
@@ -138,7 +138,7 @@ Partial Class DialogDesignHierarchy
                     PopupMenu.Items.Add(New ToolStripSeparator)
                 End If
 
-                MyLevel = CType(MyMember.Level.ChildLevel, Level)
+                MyLevel = CType(MyMember.Level.Next, Level)
 
                 '---------------------------------------------------------------------
                 '<< Children Inner Set >>
@@ -173,8 +173,8 @@ Partial Class DialogDesignHierarchy
                     MyItem.Tag = MyQualifiedMember
                     MenuDescendants.DropDownItems.Add(MyItem)
 
-                    If MyLevel.ChildLevel IsNot Nothing Then
-                        MyLevel = CType(MyLevel.ChildLevel, Level)
+                    If MyLevel.Next IsNot Nothing Then
+                        MyLevel = CType(MyLevel.Next, Level)
                     Else
                         MyLevel = Nothing
                     End If

@@ -136,13 +136,13 @@ Partial Public Class DialogDesignHierarchy
 
                 For Each mParserObject In MyParserObjects
 
-                    If Not mParserObject.Value Is Nothing Then
+                    If Not mParserObject.ServerObject Is Nothing Then
                         Select Case True
                             ' GetType() Is GetType(...) matches the exact type only. A subclass of
                             ' a listed type matches no Case and is skipped, so the order of the
                             ' cases does not matter.
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)
-                                Dim mHierarchy As Cydalio.Connectors.Olap.Hierarchy = CType(mParserObject.Value, Cydalio.Connectors.Olap.Hierarchy)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)
+                                Dim mHierarchy As Cydalio.Connectors.Olap.Hierarchy = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Hierarchy)
                                 Dim mItemHierarchy As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 ' A hierarchy is wrapped in a new CVMember before it goes into the
                                 ' Tag. The other kinds store the parser value itself.
@@ -153,108 +153,108 @@ Partial Public Class DialogDesignHierarchy
                                 mItemHierarchy.Checked = True
                                 Me.grdItems.Items.Add(mItemHierarchy)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.Level)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Level)
                                 Dim mItemLevel As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
-                                mItemLevel.ImageIndex = CType(mParserObject.Value, Cydalio.Connectors.Olap.Level).Dimension.ImageIndex
-                                mItemLevel.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.Level).Name
-                                mItemLevel.Tag = CType(mParserObject.Value, Cydalio.Connectors.Olap.Level)
+                                mItemLevel.ImageIndex = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level).Dimension.ImageIndex
+                                mItemLevel.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level).Name
+                                mItemLevel.Tag = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level)
                                 mItemLevel.Checked = True
                                 Me.grdItems.Items.Add(mItemLevel)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
                                 Dim mItemMember As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemMember.ImageIndex = 82
-                                mItemMember.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.Member).Name
-                                mItemMember.Tag = mParserObject.Value
+                                mItemMember.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Member).Name
+                                mItemMember.Tag = mParserObject.ServerObject
                                 mItemMember.Checked = True
                                 Me.grdItems.Items.Add(mItemMember)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Olap.Data.PivotMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Olap.Data.PivotMember)
                                 Dim mItemPivot As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemPivot.ImageIndex = 82
-                                mItemPivot.Text = CType(mParserObject.Value, Cydalio.Olap.Data.PivotMember).Name
-                                mItemPivot.Tag = mParserObject.Value
+                                mItemPivot.Text = CType(mParserObject.ServerObject, Cydalio.Olap.Data.PivotMember).Name
+                                mItemPivot.Tag = mParserObject.ServerObject
                                 mItemPivot.Checked = True
                                 Me.grdItems.Items.Add(mItemPivot)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
                                 Dim mItemMeasure As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemMeasure.ImageIndex = 77
-                                mItemMeasure.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.Measure).Name
-                                mItemMeasure.Tag = mParserObject.Value
+                                mItemMeasure.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Measure).Name
+                                mItemMeasure.Tag = mParserObject.ServerObject
                                 mItemMeasure.Checked = True
                                 Me.grdItems.Items.Add(mItemMeasure)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CVMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVMember)
                                 Dim mItemMethod As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemMethod.ImageIndex = 84
-                                mItemMethod.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.CVMember).Caption
-                                mItemMethod.Tag = mParserObject.Value
+                                mItemMethod.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVMember).Caption
+                                mItemMethod.Tag = mParserObject.ServerObject
                                 mItemMethod.Checked = True
                                 Me.grdItems.Items.Add(mItemMethod)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CVRangeMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVRangeMember)
                                 Dim mItemRange As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemRange.ImageIndex = 89
-                                mItemRange.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.CVRangeMember).Caption
-                                mItemRange.Tag = mParserObject.Value
+                                mItemRange.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVRangeMember).Caption
+                                mItemRange.Tag = mParserObject.ServerObject
                                 mItemRange.Checked = True
                                 Me.grdItems.Items.Add(mItemRange)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CVTimeMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVTimeMember)
                                 Dim mItemTime As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemTime.ImageIndex = 84
-                                mItemTime.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.CVTimeMember).Caption
-                                mItemTime.Tag = mParserObject.Value
+                                mItemTime.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVTimeMember).Caption
+                                mItemTime.Tag = mParserObject.ServerObject
                                 mItemTime.Checked = True
                                 Me.grdItems.Items.Add(mItemTime)
 
                             ' Calculated members, calculated sets and named sets also become
                             ' checked nodes at the top level of the tree. They are added after the
                             ' loaded members, so they appear at the end of the root list.
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
                                 Dim mItemCalcMember As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemCalcMember.ImageIndex = 84
-                                mItemCalcMember.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.CalculatedMember).Name
-                                mItemCalcMember.Tag = mParserObject.Value
+                                mItemCalcMember.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).Name
+                                mItemCalcMember.Tag = mParserObject.ServerObject
                                 mItemCalcMember.Checked = True
                                 Me.grdItems.Items.Add(mItemCalcMember)
-                                Dim mNodeCalcMember As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.Value, Cydalio.Connectors.Olap.CalculatedMember).Name, 84, 84)
-                                mNodeCalcMember.Tag = mParserObject.Value
+                                Dim mNodeCalcMember As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).Name, 84, 84)
+                                mNodeCalcMember.Tag = mParserObject.ServerObject
                                 mNodeCalcMember.Checked = True
                                 Me.tvMembers.Nodes.Add(mNodeCalcMember)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
                                 Dim mItemCalcSet As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemCalcSet.ImageIndex = 90
-                                mItemCalcSet.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.CalculatedSet).Name
-                                mItemCalcSet.Tag = mParserObject.Value
+                                mItemCalcSet.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedSet).Name
+                                mItemCalcSet.Tag = mParserObject.ServerObject
                                 mItemCalcSet.Checked = True
                                 Me.grdItems.Items.Add(mItemCalcSet)
-                                Dim mNodeCalcSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.Value, Cydalio.Connectors.Olap.CalculatedSet).Name, 90, 90)
-                                mNodeCalcSet.Tag = mParserObject.Value
+                                Dim mNodeCalcSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedSet).Name, 90, 90)
+                                mNodeCalcSet.Tag = mParserObject.ServerObject
                                 mNodeCalcSet.Checked = True
                                 Me.tvMembers.Nodes.Add(mNodeCalcSet)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
                                 Dim mItemNamedSet As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemNamedSet.ImageIndex = 90
-                                mItemNamedSet.Text = CType(mParserObject.Value, Cydalio.Connectors.Olap.NamedSet).Name
-                                mItemNamedSet.Tag = mParserObject.Value
+                                mItemNamedSet.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.NamedSet).Name
+                                mItemNamedSet.Tag = mParserObject.ServerObject
                                 mItemNamedSet.Checked = True
                                 Me.grdItems.Items.Add(mItemNamedSet)
-                                Dim mNodeNamedSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.Value, Cydalio.Connectors.Olap.NamedSet).Name, 90, 90)
-                                mNodeNamedSet.Tag = mParserObject.Value
+                                Dim mNodeNamedSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.NamedSet).Name, 90, 90)
+                                mNodeNamedSet.Tag = mParserObject.ServerObject
                                 mNodeNamedSet.Checked = True
                                 Me.tvMembers.Nodes.Add(mNodeNamedSet)
 
-                            Case mParserObject.Value.GetType() Is GetType(Cydalio.Connectors.Olap.CVMdxMember)
+                            Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVMdxMember)
                                 Dim mItemMDX As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemMDX.ImageIndex = 90
                                 ' An MDX item always shows the fixed text "MDX" instead of a name
                                 ' or caption.
                                 mItemMDX.Text = "MDX"
-                                mItemMDX.Tag = mParserObject.Value
+                                mItemMDX.Tag = mParserObject.ServerObject
                                 mItemMDX.Checked = True
                                 Me.grdItems.Items.Add(mItemMDX)
 

@@ -90,7 +90,7 @@ Partial Public Class DialogDesignHierarchy
 
                 For Each MyParserObject As ParserObject In MyParserObjects
 
-                    If Not MyParserObject.Value Is Nothing Then
+                    If Not MyParserObject.ServerObject Is Nothing Then
 
                         ' Types are compared exactly, so an object whose type derives from one of
                         ' these classes matches no case and is not listed.
@@ -98,10 +98,10 @@ Partial Public Class DialogDesignHierarchy
 
                             ' A hierarchy is not tagged directly. It is wrapped in a CVMember, so
                             ' the item's Tag is the wrapper.
-                            Case MyParserObject.Value.GetType() Is GetType(Hierarchy)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(Hierarchy)
                                 Dim MyHierarchy As Hierarchy
 
-                                MyHierarchy = CType(MyParserObject.Value, Hierarchy)
+                                MyHierarchy = CType(MyParserObject.ServerObject, Hierarchy)
                                 Dim MyListViewItem2 As New ListViewItem
                                 Dim MyCVMember As New CVMember(MyHierarchy)
                                 MyListViewItem2.ImageIndex = 58
@@ -110,26 +110,26 @@ Partial Public Class DialogDesignHierarchy
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(Level)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(Level)
                                 Dim MyListViewItem2 As New ListViewItem
 
-                                MyListViewItem2.ImageIndex = CType(MyParserObject.Value, Level).Dimension.ToHierarchyImageIndex()
-                                MyListViewItem2.Text = CType(MyParserObject.Value, Level).Caption
-                                MyListViewItem2.Tag = CType(MyParserObject.Value, Level)
+                                MyListViewItem2.ImageIndex = CType(MyParserObject.ServerObject, Level).Dimension.ToHierarchyImageIndex()
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, Level).Caption
+                                MyListViewItem2.Tag = CType(MyParserObject.ServerObject, Level)
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(Member)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(Member)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 82
-                                MyListViewItem2.Text = CType(MyParserObject.Value, Member).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, Member).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 ' A member of the measures dimension is replaced by the cube
                                 ' measure of the same name. If no measure has that name, the item
                                 ' keeps the Member as its Tag and icon 82.
-                                If CType(MyParserObject.Value, Member).Dimension.IsMeasures Then
-                                    Dim MyMeasure = CType(m_OlapCube.Measures(CType(MyParserObject.Value, Member).Name), Measure)
+                                If CType(MyParserObject.ServerObject, Member).Dimension.IsMeasures Then
+                                    Dim MyMeasure = CType(m_OlapCube.Measures(CType(MyParserObject.ServerObject, Member).Name), Measure)
                                     If Not MyMeasure Is Nothing Then
                                         MyListViewItem2.ImageIndex = 77
                                         MyListViewItem2.Tag = MyMeasure
@@ -138,71 +138,71 @@ Partial Public Class DialogDesignHierarchy
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(Measure)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(Measure)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 77
-                                MyListViewItem2.Text = CType(MyParserObject.Value, Measure).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, Measure).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(KPIMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(KPIMember)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 59
-                                MyListViewItem2.Text = CType(MyParserObject.Value, KPIMember).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, KPIMember).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(CVMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(CVMember)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 84
-                                MyListViewItem2.Text = CType(MyParserObject.Value, CVMember).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, CVMember).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(CVRangeMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(CVRangeMember)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 89
-                                MyListViewItem2.Text = CType(MyParserObject.Value, CVRangeMember).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, CVRangeMember).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
-                            Case MyParserObject.Value.GetType() Is GetType(CVTimeMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(CVTimeMember)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 84
-                                MyListViewItem2.Text = CType(MyParserObject.Value, CVTimeMember).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, CVTimeMember).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
 
                             ' Calculated members are the only case added to both the list and the
                             ' tree. In the tree they become checked root nodes next to the
                             ' dimension.
-                            Case MyParserObject.Value.GetType() Is GetType(CalculatedMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(CalculatedMember)
                                 Dim MyListViewItem2 As New ListViewItem
 
                                 MyListViewItem2.ImageIndex = 84
-                                MyListViewItem2.Text = CType(MyParserObject.Value, CalculatedMember).Caption
-                                MyListViewItem2.Tag = MyParserObject.Value
+                                MyListViewItem2.Text = CType(MyParserObject.ServerObject, CalculatedMember).Caption
+                                MyListViewItem2.Tag = MyParserObject.ServerObject
                                 MyListViewItem2.Checked = True
                                 Me.lvwEstimateMembers.Items.Add(MyListViewItem2)
-                                Dim MyTreeNode As New TreeNode(CType(MyParserObject.Value, CalculatedMember).Caption, 84, 84)
-                                MyTreeNode.Tag = MyParserObject.Value
+                                Dim MyTreeNode As New TreeNode(CType(MyParserObject.ServerObject, CalculatedMember).Caption, 84, 84)
+                                MyTreeNode.Tag = MyParserObject.ServerObject
                                 MyTreeNode.Checked = True
                                 Me.tvwSelectedObjects.Nodes.Add(MyTreeNode)
 
-                            Case MyParserObject.Value.GetType() Is GetType(CVMdxMember)
+                            Case MyParserObject.ServerObject.GetType() Is GetType(CVMdxMember)
                                 Dim MyCVMdxMember As CVMdxMember
 
-                                MyCVMdxMember = CType(MyParserObject.Value, CVMdxMember)
+                                MyCVMdxMember = CType(MyParserObject.ServerObject, CVMdxMember)
                                 ' Runs only while nothing has been listed yet and the member set
                                 ' holds entries. Any CVMdxMember after the first listed object
                                 ' does nothing.
