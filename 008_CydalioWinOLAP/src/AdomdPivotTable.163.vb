@@ -53,9 +53,9 @@ Partial Public Class AdomdPivotTable
                     Using mvarDialogCalculatedMember
                         mvarDialogCalculatedMember.CalculatedMember = Nothing
                         mvarDialogCalculatedMember.ShowDialog(Me)
-                        ' Only a dirty dialog yields a member. Otherwise it stays Nothing and
+                        ' Only a confirmed dialog yields a member. Otherwise it stays Nothing and
                         ' the query is left unchanged.
-                        If mvarDialogCalculatedMember.IsDirty = True Then
+                        If mvarDialogCalculatedMember.DialogOk = True Then
                             mvarCalculatedMember = mvarDialogCalculatedMember.CalculatedMember
                         End If
                     End Using
@@ -96,9 +96,9 @@ Partial Public Class AdomdPivotTable
                     Using mvarDialogTempCalculatedMember
                         mvarDialogTempCalculatedMember.CalculatedMember = mvarTempCalculatedMember
                         mvarDialogTempCalculatedMember.ShowDialog(Me)
-                        ' Nothing is read back from the dialog. Only the dirty flag decides
+                        ' Nothing is read back from the dialog. Only the dialog's OK decides
                         ' whether the axis is rebuilt.
-                        If mvarDialogTempCalculatedMember.IsDirty = True Then
+                        If mvarDialogTempCalculatedMember.DialogOk = True Then
                             mvarSave = True
                         End If
                     End Using

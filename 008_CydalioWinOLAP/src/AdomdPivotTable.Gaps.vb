@@ -363,6 +363,14 @@ Partial Public Class AdomdPivotTable
         Return Nothing
     End Function
 
+    ''' <summary>The measure of the selected data cell (011's icon set and data bar menus).</summary>
+    Public Overrides ReadOnly Property SelectedObject() As Object
+        Get
+            If Me.IsCellSelected Then Return GetPivotMeasure(Me.Row, Me.Col)
+            Return Nothing
+        End Get
+    End Property
+
 #Region " Distribution analysis "
 
     ''' <summary>
