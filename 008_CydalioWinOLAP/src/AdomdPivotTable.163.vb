@@ -40,16 +40,16 @@ Partial Public Class AdomdPivotTable
 
         mvarMdx = String.Empty
         Select Case MyOperation
-            Case PivotTableOperations.CalculatedMemberCreate
+            Case PivotTableOperations.CalculatedMember_Create
                 If MyObject Is Nothing Then Exit Sub
                 If MyObject.GetType Is GetType(Hierarchy) Then
                     mvarHierarchy = MyObject
                     mvarAxis = GetTableAxisIndex(mvarHierarchy)
                     ' A hierarchy on no axis has nowhere to place the member, so the dialog is
                     ' never shown.
-                    If mvarAxis = PivotAxisIndex.NullAxis Then Exit Sub
+                    If mvarAxis = PivotAxisIndex.None Then Exit Sub
                     mvarCalculatedMember = Nothing
-                    mvarDialogCalculatedMember = New DialogPivotCalculatedMember(Me, mvarHierarchy, Images, HasColoredIcons, Me)
+                    mvarDialogCalculatedMember = New DialogPivotCalculatedMember(Me, mvarHierarchy, ImageList16, ColorSchema, Me)
                     Using mvarDialogCalculatedMember
                         mvarDialogCalculatedMember.CalculatedMember = Nothing
                         mvarDialogCalculatedMember.ShowDialog(Me)
@@ -65,23 +65,23 @@ Partial Public Class AdomdPivotTable
                             ' On the slicer axis no member is added and the MDX stays empty,
                             ' so no query is run.
                             Case PivotAxisIndex.Slicer
-                                mvarParserHierarchy = ParserBuilder.FilterParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
+                                mvarParserHierarchy = ParserBuilder.FilterParser.ParserHierarchies(mvarHierarchy.UniqueName)
                             Case PivotAxisIndex.AxisIndexColumn
-                                mvarParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
+                                mvarParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.UniqueName)
                                 ' The member is added before the rebuild so that the rebuilt
                                 ' MDX includes it.
-                                ParserBuilder.ColumnParser.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
-                                ParserBuilder.ColumnParser.RebuildAxis(mvarAxis, False)
-                                mvarMdx = mvarParserBuilder.MDX
+                                ParserBuilder.ColumnParser.AddParserObject(New ParserObject(mvarCalculatedMember), True)
+                                ParserBuilder.ColumnParser.PrepareMdx(mvarAxis, False)
+                                mvarMdx = CStr(mvarParserBuilder)
                             Case PivotAxisIndex.AxisIndexRow
-                                mvarParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.DimensionHierarchyName)
-                                ParserBuilder.RowParser.AddCalculatedMember(mvarCalculatedMember.UniqueName, True)
-                                ParserBuilder.RowParser.RebuildAxis(mvarAxis, False)
-                                mvarMdx = mvarParserBuilder.MDX
+                                mvarParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.UniqueName)
+                                ParserBuilder.RowParser.AddParserObject(New ParserObject(mvarCalculatedMember), True)
+                                ParserBuilder.RowParser.PrepareMdx(mvarAxis, False)
+                                mvarMdx = CStr(mvarParserBuilder)
                         End Select
                     End If
                 End If
-            Case PivotTableOperations.CalculatedMemberUpdate
+            Case PivotTableOperations.CalculatedMember_Edit
                 If MyObject Is Nothing Then Exit Sub
                 If MyObject.GetType Is GetType(CalculatedMember) Then
                     mvarTempCalculatedMember = MyObject
@@ -91,8 +91,8 @@ Partial Public Class AdomdPivotTable
                     If mvarTempHierarchy Is Nothing Then Exit Sub
                     mvarTempAxis = GetTableAxisIndex(mvarTempHierarchy)
                     mvarSave = False
-                    If mvarTempAxis = PivotAxisIndex.NullAxis Then Exit Sub
-                    mvarDialogTempCalculatedMember = New DialogPivotCalculatedMember(Me, mvarTempCalculatedMember, Images, HasColoredIcons, Me)
+                    If mvarTempAxis = PivotAxisIndex.None Then Exit Sub
+                    mvarDialogTempCalculatedMember = New DialogPivotCalculatedMember(Me, mvarTempCalculatedMember, ImageList16, ColorSchema, Me)
                     Using mvarDialogTempCalculatedMember
                         mvarDialogTempCalculatedMember.CalculatedMember = mvarTempCalculatedMember
                         mvarDialogTempCalculatedMember.ShowDialog(Me)
@@ -108,17 +108,17 @@ Partial Public Class AdomdPivotTable
                         ' the MDX empty.
                         Select Case mvarTempAxis
                             Case PivotAxisIndex.AxisIndexColumn
-                                mvarTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarTempHierarchy.DimensionHierarchyName)
-                                ParserBuilder.ColumnParser.RebuildAxis(mvarTempAxis, True)
-                                mvarMdx = mvarParserBuilder.MDX
+                                mvarTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarTempHierarchy.UniqueName)
+                                ParserBuilder.ColumnParser.PrepareMdx(mvarTempAxis, True)
+                                mvarMdx = CStr(mvarParserBuilder)
                             Case PivotAxisIndex.AxisIndexRow
-                                mvarTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarTempHierarchy.DimensionHierarchyName)
-                                ParserBuilder.RowParser.RebuildAxis(mvarTempAxis, True)
-                                mvarMdx = mvarParserBuilder.MDX
+                                mvarTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarTempHierarchy.UniqueName)
+                                ParserBuilder.RowParser.PrepareMdx(mvarTempAxis, True)
+                                mvarMdx = CStr(mvarParserBuilder)
                         End Select
                     End If
                 End If
-            Case PivotTableOperations.CalculatedMemberDelete
+            Case PivotTableOperations.CalculatedMember_Remove
                 If MyObject Is Nothing Then Exit Sub
                 If MyObject.GetType Is GetType(CalculatedMember) Then
                     mvarNewTempCalculatedMember = MyObject
@@ -128,21 +128,21 @@ Partial Public Class AdomdPivotTable
                     If mvarNewTempHierarchy Is Nothing Then Exit Sub
                     mvarNewTempAxis = GetTableAxisIndex(mvarNewTempHierarchy)
                     mvarNewTempParserHierarchy = Nothing
-                    ' No NullAxis check is needed here, because only the column and row cases
+                    ' No None axis check is needed here, because only the column and row cases
                     ' act. Any other axis leaves the MDX empty.
                     Select Case mvarNewTempAxis
                         Case PivotAxisIndex.AxisIndexColumn
-                            mvarNewTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            mvarNewTempParserHierarchy = ParserBuilder.ColumnParser.ParserHierarchies(mvarNewTempHierarchy.UniqueName)
                             ' The member is removed before the rebuild so that the new MDX no
                             ' longer refers to it.
                             ParserBuilder.ColumnParser.RemoveCalculatedMember(mvarNewTempCalculatedMember)
-                            ParserBuilder.ColumnParser.RebuildAxis(mvarNewTempAxis, True)
-                            mvarMdx = mvarParserBuilder.MDX
+                            ParserBuilder.ColumnParser.PrepareMdx(mvarNewTempAxis, True)
+                            mvarMdx = CStr(mvarParserBuilder)
                         Case PivotAxisIndex.AxisIndexRow
-                            mvarNewTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarNewTempHierarchy.DimensionHierarchyName)
+                            mvarNewTempParserHierarchy = ParserBuilder.RowParser.ParserHierarchies(mvarNewTempHierarchy.UniqueName)
                             ParserBuilder.RowParser.RemoveCalculatedMember(mvarNewTempCalculatedMember)
-                            ParserBuilder.RowParser.RebuildAxis(mvarNewTempAxis, True)
-                            mvarMdx = mvarParserBuilder.MDX
+                            ParserBuilder.RowParser.PrepareMdx(mvarNewTempAxis, True)
+                            mvarMdx = CStr(mvarParserBuilder)
                     End Select
                 End If
         End Select

@@ -371,11 +371,23 @@ Partial Public Class AdomdPivotTable
         End Get
     End Property
 
+    ''' <summary>
+    ''' The axis of the table's query that shows the hierarchy: the columns, else the rows of its
+    ''' parser builder; None when neither does.
+    ''' </summary>
+    Private Function GetTableAxisIndex(ByRef MyHierarchy As Cydalio.Connectors.Olap.Hierarchy) As Cydalio.Olap.Data.PivotAxisIndex
+        If mvarParserBuilder Is Nothing OrElse MyHierarchy Is Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.None
+        If mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName) IsNot Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
+        If mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName) IsNot Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
+        Return Cydalio.Olap.Data.PivotAxisIndex.None
+    End Function
+
 #Region " Distribution analysis "
 
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
-    ''' distribution analysis is run over the grid; the rest go to the base table.
+    ''' distribution analysis is run over the grid, a calculated member is created, edited or
+    ''' removed on its axis; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
         Select Case MyOperation
@@ -391,6 +403,8 @@ Partial Public Class AdomdPivotTable
                 Me.RunDistributionAnalysis(MyObject)
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
+            Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
+                Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select
