@@ -2,7 +2,7 @@ Imports Cydalio.Common.Constants
 
 ''' <summary>
 ''' Appearance settings that the dialogs' designers set on the tab control (006's
-''' DialogPivotCalculatedMember, FormNamedSet, FormCalculatedSet, DialogDesignHierarchy). ShowTabs shows or hides the tab strip (HideTabs); the
+''' DialogPivotCalculatedMember, FormNamedSet, FormCalculatedSet, DialogDesignHierarchy; 011 DistributionExplorer). ShowTabs shows or hides the tab strip (HideTabs); the
 ''' control keeps the others as stored values, its painting using its own colours and look (TabLook,
 ''' SuperHeaderType, CPColorSchema).
 ''' </summary>
@@ -14,6 +14,14 @@ Partial Public Class CPTabControl
     Public Property HeaderBackColor As Color
     Public Property HotTextColor As Color
     Public Property HoverSelect As Boolean
+    Public Property EnableDisabledHover As Boolean
+    Public Property FadeColor As Color
+    Public Property FadeEnabled As Boolean
+    Public Property HighlightBorderColor As Color
+    Public Property HighlightTextColor As Color
+    Public Property OverlapTabs As Boolean
+    Public Property ShowArrows As Boolean
+    Public Property TextShadowColor As Color
     Public Property MenuColorSchema As ColorSchemaEnum
     Public Property RoundedTabs As Boolean
     Public Property TabBackColor As Color

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Settings that the dialogs' designers set on a tab page (006's DialogPivotCalculatedMember,
-''' FormNamedSet, FormCalculatedSet, DialogDesignHierarchy),
+''' FormNamedSet, FormCalculatedSet, DialogDesignHierarchy; 011 DistributionExplorer),
 ''' kept as stored values: the tab control lays out and paints the header itself.
 ''' </summary>
 Partial Public Class CPTabPage
@@ -16,5 +16,7 @@ Partial Public Class CPTabPage
     Public Property CaptionColor As Color
     Public Property CloseImage As Image
     Public Property SmartBorder3D As Object
+    Public Property ActiveBackColor As Color
+    Public Property SmallImage As Image
 
 End Class

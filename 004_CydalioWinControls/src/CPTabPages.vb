@@ -45,6 +45,14 @@ Public Class CPTabPages
 
     End Function
 
+    ''' <summary>
+    ''' Adds a page under the given tab text (011 DistributionExplorer).
+    ''' </summary>
+    Public Function Add(ByVal MyPanel As CPTabPage, ByVal MyText As String) As Integer
+        MyPanel.Text = MyText
+        Return Add(MyPanel)
+    End Function
+
     Public Sub Insert(ByVal Index As Integer, ByVal MyPanel As CPTabPage)
 
         ' Inserts an object in the collection list.
