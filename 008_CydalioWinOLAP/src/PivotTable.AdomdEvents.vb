@@ -274,15 +274,14 @@ Partial Public Class AdomdPivotTable
 
                 If ColMembers.Count = 0 Then
                     ' Opens a multi-select member picker for the dropped object's hierarchy.
-                    fDimSel = New Cydalio.Win.OLAP.Source.DialogSelectFilterMembers(pchDim, Me.DocumentTree, True)
+                    fDimSel = New Cydalio.Win.OLAP.Source.DialogSelectFilterMembers(pchDim, Me.ColorSchema, True)
 
                     Try
-                        fDimSel.Connection = Me.Connection
                         fDimSel.MultiSelect = True
                         fDimSel.ShowDialog()
                         ' If the dialog is cancelled, ColMembers stays the empty collection from
                         ' above and the method exits without changing the filter.
-                        If fDimSel.Accepted Then
+                        If fDimSel.DialogOk Then
                             ColMembers = fDimSel.ParserObjects
                         End If
                     Finally
@@ -296,16 +295,14 @@ Partial Public Class AdomdPivotTable
                 If ColMembers Is Nothing Then Exit Sub
                 If ColMembers.Count <= 0 Then Exit Sub
 
-                ' The filter hierarchy is replaced, but the members are appended to whatever the
-                ' filter axis already holds.
-                Me.ParserQuery.FilterAxis.Hierarchy = pchDim
+                ' The members are appended to whatever the filter axis already holds.
                 ' Reuses pgObj as the loop variable; its earlier value is not needed in this
                 ' branch.
                 For Each pgObj In ColMembers
-                    Me.ParserQuery.FilterAxis.Members.Add(pgObj)
+                    mvarParserBuilder.FilterParser.AddParserObject(pgObj)
                 Next
-                ' The filter axis is switched on only after at least one member has been added.
-                Me.ParserQuery.FilterAxis.Active = True
+                ' The filter axis is prepared only after at least one member has been added.
+                mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
 
                 strQuery = CStr(mvarParserBuilder)
                 If Not String.IsNullOrEmpty(strQuery) Then
