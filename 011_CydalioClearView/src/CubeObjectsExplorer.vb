@@ -191,8 +191,7 @@ Public Class CubeObjectsExplorer
             Exit Sub
         End If
         Select Case MyProperty
-            Case CubeObjectsSourceEnum.AddDimensionFilter, CubeObjectsSourceEnum.AddDimensionEquals, CubeObjectsSourceEnum.AddDimensionExcludes, _
-                  CubeObjectsSourceEnum.AddDimensionContains, CubeObjectsSourceEnum.AddDimensionDoesNotContain
+            Case CubeObjectsSourceEnum.AddToRow, CubeObjectsSourceEnum.AddToColumn, CubeObjectsSourceEnum.AddToFilter
                 myPivotTable.DoDimensionSourceRequest(MyProperty, MyData)
             Case CubeObjectsSourceEnum.BrowseKPIs
                 Me.Caller.BrowseKPIs()
@@ -275,7 +274,7 @@ Public Class CubeObjectsExplorer
         If myDimensionSource Is Nothing Then
             ' Do First time Initialization
             myCube = MyPivotTable.Cube
-            myDimensionSource = New DimOlapReport(myCube, DimensionDisplayMode.NeverShowDimension, DimensionDisplayDepth.EntireTree, DimensionUsage.NotSet)
+            myDimensionSource = New DimOlapReport(myCube, DimensionDisplayMode.Dimensions, DimensionDisplayDepth.LevelsAndMembers, DimensionUsage.Default)
             myDimensionSource.Dock = DockStyle.Fill
             If Not myDimensionSource Is Nothing Then
                 'Add the Event Handlers with these sources
@@ -311,7 +310,7 @@ Public Class CubeObjectsExplorer
         myMeasureSource = MeasureSources()(MyPivotTable.Cube)
         If myMeasureSource Is Nothing Then
             myCube = MyPivotTable.Cube
-            myMeasureSource = New DimOlapReport(myCube, DimensionDisplayMode.NeverShow, DimensionDisplayDepth.EntireTree, DimensionUsage.NotSet)
+            myMeasureSource = New DimOlapReport(myCube, DimensionDisplayMode.Measures, DimensionDisplayDepth.LevelsAndMembers, DimensionUsage.Default)
             myMeasureSource.Dock = DockStyle.Fill
             If Not myMeasureSource Is Nothing Then
                 AddHandler myMeasureSource.PropertyChanged, AddressOf OnPivotMetaDataSource
@@ -343,7 +342,7 @@ Public Class CubeObjectsExplorer
         ' Named sets ignore MyRefresh. Once created, the source is never reinitialised here.
         If myPropertySource Is Nothing Then
             myCube = MyPivotTable.Cube
-            myPropertySource = New DimOlapReport(myCube, DimensionDisplayMode.NamedSets, DimensionDisplayDepth.EntireTree, DimensionUsage.NotSet)
+            myPropertySource = New DimOlapReport(myCube, DimensionDisplayMode.NamedSets, DimensionDisplayDepth.LevelsAndMembers, DimensionUsage.Default)
             myPropertySource.Dock = DockStyle.Fill
             If Not myPropertySource Is Nothing Then
                 AddHandler myPropertySource.PropertyChanged, AddressOf OnPivotMetaDataSource

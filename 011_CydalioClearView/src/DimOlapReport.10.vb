@@ -144,7 +144,7 @@ Partial Public Class DimOlapReport
                 Try
                     FormCalculatedSet.CalculatedSet = Nothing
                     FormCalculatedSet.ShowDialog(Me)
-                    If FormCalculatedSet.Accepted Then OlapCalculatedSet = FormCalculatedSet.CalculatedSet
+                    If FormCalculatedSet.DialogOk Then OlapCalculatedSet = FormCalculatedSet.CalculatedSet
                 Finally
                     If FormCalculatedSet IsNot Nothing Then FormCalculatedSet.Dispose()
                 End Try
@@ -163,7 +163,7 @@ Partial Public Class DimOlapReport
 
                 ' The dialog works against the cube's measures hierarchy. The clicked group is
                 ' used only when the measure is created from the result.
-                DialogMeasureMember = New Source.DialogPivotCalculatedMember(Me, Me.Cube.MeasuresHierarchy, ImageList, ColorSchema, Me)
+                DialogMeasureMember = New Source.DialogPivotCalculatedMember(Me, Me.Cube.MeasureHeirarchy, ImageList, ColorSchema, Me)
 
                 Try
                     DialogMeasureMember.CalculatedMember = Nothing
@@ -175,9 +175,9 @@ Partial Public Class DimOlapReport
 
                 If MeasureCalculatedMember IsNot Nothing Then
 
-                    CalculatedMeasure = MeasureCalculatedMember.CreateMeasure(OlapMeasureGroup)
+                    CalculatedMeasure = MeasureCalculatedMember.GetMeasure(OlapMeasureGroup)
 
-                    ' CreateMeasure can return Nothing, and then the group is left unchanged.
+                    ' GetMeasure can return Nothing, and then the group is left unchanged.
                     If CalculatedMeasure Is Nothing Then Exit Sub
 
                     ' The node is tagged with the object Add returns, not with CalculatedMeasure.
@@ -250,14 +250,14 @@ Partial Public Class DimOlapReport
                 Try
                     DialogNamedSet.NamedSet = Nothing
                     DialogNamedSet.ShowDialog(Me)
-                    If DialogNamedSet.Accepted Then OlapNamedSet = DialogNamedSet.NamedSet
+                    If DialogNamedSet.DialogOk Then OlapNamedSet = DialogNamedSet.NamedSet
                 Finally
                     If DialogNamedSet IsNot Nothing Then DialogNamedSet.Dispose()
                 End Try
 
                 If OlapNamedSet IsNot Nothing Then
 
-                    TargetNamedSetGroup.AddNamedSet(OlapNamedSet)
+                    TargetNamedSetGroup.NamedSets.Add(OlapNamedSet)
                     OnMenuRefresh(Nothing, EventArgs.Empty)
 
                 End If

@@ -58,7 +58,7 @@ Partial Public Class DimOlapReport
                 msg = dim_name & " will be deleted permanently from the saved objects."
                 ' Button2 is the default, so pressing Enter answers No. Only a No result
                 ' exits. Any other result goes on to the removal.
-                result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 ' The owner is read only after the user confirms. If there is no owning
@@ -66,7 +66,7 @@ Partial Public Class DimOlapReport
                 ' Yes.
                 hierarchy = CType(menuItem.Tag, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
                 If hierarchy Is Nothing Then Exit Sub
-                hierarchy.Remove(cal)
+                hierarchy.RemoveCalculatedMember(cal)
                 ' Calculated members and sets refresh without moving the selection, and the
                 ' refresh runs whether or not a node is selected.
                 Me.OnMenuRefresh(Nothing, EventArgs.Empty)
@@ -79,12 +79,12 @@ Partial Public Class DimOlapReport
                 depName = "'" & cal_set.Name & "'"
                 Dim msg As String
                 msg = depName & " will be deleted permanently from the saved objects."
-                result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 hierarchy = CType(menuItem.Tag, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                 If hierarchy Is Nothing Then Exit Sub
-                hierarchy.Remove(cal_set)
+                hierarchy.RemoveCalculatedSet(cal_set)
                 Me.OnMenuRefresh(Nothing, EventArgs.Empty)
             Case menuItem.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.MeasureGroup)
                 Dim Measuregroup As Cydalio.Connectors.Olap.MeasureGroup
@@ -94,12 +94,12 @@ Partial Public Class DimOlapReport
                 Measuregroup = CType(menuItem.Tag, Cydalio.Connectors.Olap.MeasureGroup)
                 depName = "'" & Measuregroup.Name & "'"
                 Dim msg As String = depName & " will be deleted permanently from the saved objects."
-                result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 level = Measuregroup.Level
                 If level Is Nothing Then Exit Sub
-                level.Remove(Measuregroup)
+                level.RemoveMeasureGroup(Measuregroup)
                 ' The selection moves to the parent before refreshing, so the refresh starts
                 ' from a node that still exists. With no selection or a root node, the object
                 ' is still removed but the tree is not refreshed.
@@ -115,7 +115,7 @@ Partial Public Class DimOlapReport
                 depName = "'" & Measure.Name & "'"
                 Dim result As DialogResult
                 Dim msg As String = depName & " will be deleted permanently from the saved objects."
-                result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 mgroup = Measure.MeasureGroup
@@ -133,7 +133,7 @@ Partial Public Class DimOlapReport
                 nset_group = CType(menuItem.Tag, Cydalio.Connectors.Olap.NamedSetGroup)
                 str_nset_group = "'" & nset_group.Name & "'"
                 str_nset_group = str_nset_group & " will be deleted permanently from the saved objects."
-                result = MessageXBox.Show(str_nset_group, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(str_nset_group, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 Cu = nset_group.Cube
@@ -154,7 +154,7 @@ Partial Public Class DimOlapReport
                 depName = "'" & Item2.Name & "'"
                 Dim msg As String
                 msg = depName & " will be deleted permanently from the saved objects."
-                result = MessageXBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
+                result = MessageBox.Show(msg, "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
                 If result = DialogResult.No Then Exit Sub
 
                 group_obj = Item2.NamedSetGroup

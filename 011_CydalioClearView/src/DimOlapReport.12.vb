@@ -6,6 +6,8 @@ Imports Cydalio.OlapParser
 Partial Public Class DimOlapReport
     Inherits Cydalio.Win.OLAP.CubeObjectsSource
 
+    Public Event ChangesMade As EventHandler
+
 #Region " MENU EVENTS AND PROCEDURES "
 
 
@@ -48,7 +50,7 @@ Partial Public Class DimOlapReport
 
                 Try
 
-                    Call .BuildTree(MyCalculatedMember)
+                    Call .LoadCalculatedMember(MyCalculatedMember)
 
                     Call .ShowDialog(Me)
 
@@ -69,7 +71,7 @@ Partial Public Class DimOlapReport
             ' The hierarchy is updated and ChangesMade raised only after the dialog is accepted
             ' and disposed; a cancel changes nothing and raises nothing.
             If ChangeMade Then
-                MyHierarchy.UpdateCalculatedMember(MyCalculatedMember)
+                MyHierarchy.EditCalculatedMember(MyCalculatedMember)
                 RaiseEvent ChangesMade(Nothing, EventArgs.Empty)
             End If
 
@@ -86,11 +88,11 @@ Partial Public Class DimOlapReport
 
             Try
 
-                Call FormCalculatedSet.BuildTree(MyCalculatedSet)
+                Call FormCalculatedSet.LoadCalculatedSet(MyCalculatedSet)
 
                 Call FormCalculatedSet.ShowDialog(Me)
 
-                If FormCalculatedSet.Accepted Then
+                If FormCalculatedSet.DialogOk Then
                     SetChangeMade = True
                 End If
 
@@ -101,7 +103,7 @@ Partial Public Class DimOlapReport
             End Try
 
             If SetChangeMade Then
-                MySetHierarchy.UpdateCalculatedSet(MyCalculatedSet)
+                MySetHierarchy.EditCalculatedSet(MyCalculatedSet)
                 RaiseEvent ChangesMade(Nothing, EventArgs.Empty)
             End If
 

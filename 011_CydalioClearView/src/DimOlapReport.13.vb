@@ -24,6 +24,17 @@ Partial Public Class DimOlapReport
    End Sub
 
 
+   ''' <summary>
+   ''' DimOlapReport: a report page tree over a cube, showing what the mode, depth and usage select
+   ''' </summary>
+   Friend Sub New(ByVal MyCube As Cube, ByVal MyDisplayMode As Cydalio.Win.OLAP.DimensionDisplayMode, ByVal MyDisplayDepth As Cydalio.Win.OLAP.DimensionDisplayDepth, ByVal MyUsage As Cydalio.Win.OLAP.DimensionUsage)
+       Me.New(Cydalio.Win.OLAP.DimensionAreaEnum.OlapReport)
+       Me.DisplayMode = MyDisplayMode
+       Me.DisplayDepth = MyDisplayDepth
+       Me.Usage = MyUsage
+       Me.Cube = MyCube
+   End Sub
+
 #End Region
    '------------------------------------------------------------------------------------------------------------------
 

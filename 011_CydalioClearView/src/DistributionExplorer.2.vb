@@ -21,11 +21,11 @@ Partial Public Class DistributionExplorer
         mvarCaller = MyCaller
         SupportShortcutMenu(Controls, True)
 
-        Caption = "Distribution explorer"
+        Text = "Distribution explorer"
 
         ' Designer-created tabs are removed so the three pages appear only once, in the order
         ' added below.
-        TabMain.Tabs.Clear()
+        TabMain.CPTabPages.Clear()
 
         TabMain.Location = New Point(0, 0)
         TabMain.Dock = DockStyle.Fill
@@ -35,9 +35,9 @@ Partial Public Class DistributionExplorer
 
         GridRangeAnalysis.Dock = DockStyle.Fill
 
-        TabMain.Tabs.Add(PageRange, "Ranges")
-        TabMain.Tabs.Add(PageRangeData, "Range data")
-        TabMain.Tabs.Add(PageRangeGraph, "Graph")
+        TabMain.CPTabPages.Add(PageRange, "Ranges")
+        TabMain.CPTabPages.Add(PageRangeData, "Range data")
+        TabMain.CPTabPages.Add(PageRangeGraph, "Graph")
 
         PageRange.Controls.Add(GridRange)
         PageRangeGraph.Controls.Add(Graph2DRange)

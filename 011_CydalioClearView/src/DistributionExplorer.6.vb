@@ -178,13 +178,6 @@ Partial Public Class DistributionExplorer
     End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallClearRangeGraph(ByVal b As Object)
-        ' b must be a DistributionExplorer; the same holds for every Call wrapper that targets
-        ' this class.
-        DirectCast(b, DistributionExplorer).ClearRangeGraph()
-    End Sub
-
-    <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetNamedStyle(ByVal b As Object, ByVal c As Object) As Object
         ' The style is looked up by name in the grid's style collection.
         Return DirectCast(b, CellStyleCollection)(DirectCast(c, String))
@@ -427,12 +420,6 @@ Partial Public Class DistributionExplorer
     End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallPrepareRangeGraph(ByVal b As Object, ByVal c As Object)
-        ' The second argument must implement Olap.Data.IDistributionAnalysis.
-        DirectCast(b, DistributionExplorer).PrepareRangeGraph(DirectCast(c, Cydalio.Olap.Data.IDistributionAnalysis))
-    End Sub
-
-    <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub SetRowColAllowMerging(ByVal b As Object, ByVal c As Boolean)
         DirectCast(b, RowCol).AllowMerging = c
     End Sub
@@ -521,11 +508,6 @@ Partial Public Class DistributionExplorer
     End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallPrepareRangeAnalysisGrid(ByVal b As Object)
-        DirectCast(b, DistributionExplorer).PrepareRangeAnalysisGrid()
-    End Sub
-
-    <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetChartHeader(ByVal b As Object) As Object
         Return DirectCast(b, C1.Win.C1Chart.C1Chart).Header
     End Function
@@ -563,13 +545,6 @@ Partial Public Class DistributionExplorer
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetSeriesX(ByVal b As Object) As Object
         Return DirectCast(b, C1.Win.C1Chart.ChartDataSeries).X
-    End Function
-
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function CopyDataIntoArray(ByVal b As Object, ByVal c As Object) As Boolean
-        ' The success flag from CopyDataIn is passed back unchanged. A False result means the
-        ' series was not filled, so the caller has to check it.
-        Return DirectCast(b, C1.Win.C1Chart.ChartDataArray).CopyDataIn(c)
     End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>

@@ -25,10 +25,10 @@ Partial Class DistributionExplorer
         Me.TabMain.BackColor = System.Drawing.SystemColors.Control
         Me.TabMain.BorderVisible = False
         Me.TabMain.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.OrangeColor
-        Me.TabMain.ContentMarginBottom = 0
-        Me.TabMain.ContentMarginLeft = 0
-        Me.TabMain.ContentMarginRight = 0
-        Me.TabMain.ContentMarginTop = 0
+        Me.TabMain.ContentPaddingBottom = 0
+        Me.TabMain.ContentPaddingLeft = 0
+        Me.TabMain.ContentPaddingRight = 0
+        Me.TabMain.ContentPaddingTop = 0
         Me.TabMain.Controls.Add(Me.PageRange)
         Me.TabMain.Controls.Add(Me.PageRangeData)
         Me.TabMain.Controls.Add(Me.PageRangeGraph)
@@ -39,8 +39,8 @@ Partial Class DistributionExplorer
         Me.TabMain.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.TabMain.HighlightBorderColor = System.Drawing.Color.FromArgb(CType(CType(49, Byte), Integer), CType(CType(106, Byte), Integer), CType(CType(197, Byte), Integer))
         Me.TabMain.HighlightTextColor = System.Drawing.Color.White
-        Me.TabMain.HoverColor = System.Drawing.Color.FromArgb(CType(CType(59, Byte), Integer), CType(CType(135, Byte), Integer), CType(CType(255, Byte), Integer))
-        Me.TabMain.HoverSelection = False
+        Me.TabMain.HotTrackColor = System.Drawing.Color.FromArgb(CType(CType(59, Byte), Integer), CType(CType(135, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.TabMain.HoverSelect = False
         Me.TabMain.ImageList = Nothing
         Me.TabMain.Location = New System.Drawing.Point(0, 0)
         Me.TabMain.MenuColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.OrangeColor
@@ -48,7 +48,7 @@ Partial Class DistributionExplorer
         Me.TabMain.OverlapTabs = False
         Me.TabMain.RoundedCorners = True
         Me.TabMain.SelectedPageIndex = 0
-        Me.TabMain.SelectedTab = Me.PageRange
+        Me.TabMain.SelectedTabPage = Me.PageRange
         Me.TabMain.ShowArrows = True
         Me.TabMain.Size = New System.Drawing.Size(200, 400)
         Me.TabMain.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Gradient
@@ -78,7 +78,7 @@ Partial Class DistributionExplorer
         Me.PageRange.SmallImage = Nothing
         Me.PageRange.TabIndex = 2
         Me.PageRange.Text = "CPTabPage"
-        Me.PageRange.ToolTipText = ""
+        Me.PageRange.ToolTip = ""
         '
         'GridRange
         '
@@ -115,7 +115,7 @@ Partial Class DistributionExplorer
         Me.PageRangeData.SmallImage = Nothing
         Me.PageRangeData.TabIndex = 4
         Me.PageRangeData.Text = "CPTabPage"
-        Me.PageRangeData.ToolTipText = ""
+        Me.PageRangeData.ToolTip = ""
         '
         'GridRangeAnalysis
         '
@@ -151,7 +151,7 @@ Partial Class DistributionExplorer
         Me.PageRangeGraph.SmallImage = Nothing
         Me.PageRangeGraph.TabIndex = 5
         Me.PageRangeGraph.Text = "CPTabPage"
-        Me.PageRangeGraph.ToolTipText = ""
+        Me.PageRangeGraph.ToolTip = ""
         '
         'DistributionExplorer
         '
