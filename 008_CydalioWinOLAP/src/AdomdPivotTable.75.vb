@@ -35,12 +35,11 @@ Partial Public Class AdomdPivotTable
         Dim MyParserFunction As ParserFunction = Nothing
         Dim FunctionsDialog As FormFunctions
 
-        FunctionsDialog = New FormFunctions(CType(Me.Cube, Cube), ConceptPivotTable, Nothing, MyFunctionName, "", "")
+        FunctionsDialog = New FormFunctions(CType(Me.Cube, Cube), Me.ColorSchema, Nothing, MyFunctionName, "", "")
         Try
-            FunctionsDialog.LoadParsers(ImageList1)
-            FunctionsDialog.SetTexts(Me)
-            If FunctionsDialog.ShowDialog Then
-                MyParserFunction = CType(FunctionsDialog.GetResult, ParserFunction)
+            FunctionsDialog.ShowDialog(Me)
+            If FunctionsDialog.DialogOk Then
+                MyParserFunction = FunctionsDialog.ParserFunction
             End If
         Finally
             If Not FunctionsDialog Is Nothing Then FunctionsDialog.Dispose()
