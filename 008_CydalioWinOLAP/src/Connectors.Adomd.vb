@@ -49,15 +49,15 @@ Partial Public Class AdomdPivotTable
         ' Stays Nothing unless the dialog is accepted, so a cancel is caught by the checks after
         ' the dialog.
         MyMembers = Nothing
-        MyDialog = New DialogSearchMembersComplex(MyHierarchy, CurrentCatalog, True)
+        MyDialog = New DialogSearchMembersComplex(MyHierarchy, Me.ColorSchema, True)
 
-        ' The dialog is disposed in Finally even if ShowDialog or reading SelectedMembers throws,
+        ' The dialog is disposed in Finally even if ShowDialog or reading Members throws,
         ' and the exception still propagates afterwards. The selection must be read inside the
         ' Try, while the dialog is still alive.
         Try
             MyDialog.ShowDialog(Me)
-            If MyDialog.Accepted Then
-                MyMembers = MyDialog.SelectedMembers
+            If MyDialog.DialogOk Then
+                MyMembers = MyDialog.Members
             End If
 
         Finally
