@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.CalculatedMember) Then Exit Sub
         If Me.ActiveTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CalculatedMember_Edit, Button.Tag)
+        Me.ActiveTable.DoThisOperation(PivotTableOperations.CalculatedMember_Edit, Button.Tag)
 
     End Sub
 

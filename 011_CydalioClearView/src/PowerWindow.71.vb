@@ -72,7 +72,7 @@ Partial Public Class PowerWindow
         ' The CalculatedMember itself is the target, not the Hierarchy it belongs to.
         If Not (button.Tag.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember)) Then Exit Sub
         If PivotTable(Me) Is Nothing Then Exit Sub
-        PivotTable(Me).Execute(PivotTableOperations.CalculatedMember_Edit, button.Tag)
+        PivotTable(Me).DoThisOperation(PivotTableOperations.CalculatedMember_Edit, button.Tag)
     End Sub
 
     Private Sub OnRemoveCalculatedMember(ByVal MySender As Object, ByVal e As System.EventArgs)
