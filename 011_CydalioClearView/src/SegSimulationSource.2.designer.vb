@@ -26,4 +26,7 @@ Partial Class SegSimulationSource
     Friend WithEvents lblContributionH As C1.Win.C1InputPanel.InputLabel
     Friend WithEvents NUDSumH As C1.Win.C1InputPanel.InputNumericBox
     Friend WithEvents lblContributionI As C1.Win.C1InputPanel.InputLabel
+    Friend WithEvents InputLabel12 As C1.Win.C1InputPanel.InputLabel
+    Friend WithEvents InputLabel22 As C1.Win.C1InputPanel.InputLabel
+    Friend WithEvents InputGroupHeader5 As C1.Win.C1InputPanel.InputGroupHeader
 End Class
