@@ -373,13 +373,18 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The axis of the table's query that shows the hierarchy: the columns, else the rows of its
-    ''' parser builder; None when neither does.
+    ''' parser builder; None when neither does (or no hierarchy is given).
     ''' </summary>
     Private Function GetTableAxisIndex(ByRef MyHierarchy As Cydalio.Connectors.Olap.Hierarchy) As Cydalio.Olap.Data.PivotAxisIndex
         If mvarParserBuilder Is Nothing OrElse MyHierarchy Is Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.None
         If mvarParserBuilder.ColumnParser.ParserHierarchies(MyHierarchy.UniqueName) IsNot Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
         If mvarParserBuilder.RowParser.ParserHierarchies(MyHierarchy.UniqueName) IsNot Nothing Then Return Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
         Return Cydalio.Olap.Data.PivotAxisIndex.None
+    End Function
+
+    ''' <summary>The axis of the table's query that shows the member's hierarchy.</summary>
+    Private Function GetTableAxisIndex(ByRef MyAdomdMember As Microsoft.AnalysisServices.AdomdClient.Member) As Cydalio.Olap.Data.PivotAxisIndex
+        Return GetTableAxisIndex(AdomdHelper.GetParentHeirarchy(CType(Me.Cube, Cydalio.Connectors.Olap.Cube), MyAdomdMember))
     End Function
 
 #Region " Distribution analysis "
