@@ -58,5 +58,6 @@ Public Enum CubeObjectsSourceEnum
     BeforeQueryExecute = AddToSubcube + 21
     AppendInEditor = AddToSubcube + 22
     AfterQueryExecute = AddToSubcube + 23
+    ContextMenu = AddToSubcube + 24
 End Enum
 End Namespace
