@@ -59,4 +59,9 @@ Public Interface IPowerPanel
     ''' <remarks></remarks>
     Sub BrowseKPIs()
 
+    ''' <summary>
+    ''' The side of a 2D graph that its legend takes (the distribution explorer's range graph starts with it)
+    ''' </summary>
+    ReadOnly Property Graph2DLegendPosition() As C1.Win.C1Chart.CompassEnum
+
 End Interface
