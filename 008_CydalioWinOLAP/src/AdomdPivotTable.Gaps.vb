@@ -122,7 +122,7 @@ Partial Public Class AdomdPivotTable
             Next
             For MyRow As Integer = 0 To MyRowCount - 1
                 For MyColumn As Integer = 0 To MyColumnCount - 1
-                    Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(MyRowAxis Is Nothing, mvarCellSet.Cells(MyColumn), mvarCellSet.Cells(MyColumn, MyRow))
+                    Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumn, MyRow)
                     Me(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn) = If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue)
                     Me.SetUserData(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, MyCell)
                 Next
@@ -155,12 +155,17 @@ Partial Public Class AdomdPivotTable
         MyPivotMeasure.PrepareData(MyRows.Count, MyColumns.Count)
         For Each MyRow As Integer In MyRows
             For Each MyColumn As Integer In MyColumns
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn, MyRow), mvarCellSet.Cells(MyColumn))
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumn, MyRow)
                 If MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value) Then MyPivotMeasure.Data.SetValue(CDbl(MyCell.Value), MyRows.IndexOf(MyRow) + 1, MyColumns.IndexOf(MyColumn) + 1)
             Next
         Next
         MyPivotMeasure.PrepareDescriptiveStatistics()
     End Sub
+
+    ''' <summary>The cell set's cell at a data column and row (a one-axis cell set has only columns).</summary>
+    Private Function CellAt(ByVal MyColumn As Integer, ByVal MyRow As Integer) As Microsoft.AnalysisServices.AdomdClient.Cell
+        Return If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn, MyRow), mvarCellSet.Cells(MyColumn))
+    End Function
 
     Private Function IsCellOfMeasure(ByVal MyRow As Integer, ByVal MyColumn As Integer, ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Boolean
         Dim MyFound As Boolean = False
@@ -255,7 +260,7 @@ Partial Public Class AdomdPivotTable
             Dim MyRow As Integer = mvarStartRow + MyPoint
             MyData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyPoint + 1))
             For MyIndex As Integer = 0 To MyColumns.Count - 1
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumns(MyIndex) - mvarStartColumn, MyPoint), mvarCellSet.Cells(MyColumns(MyIndex) - mvarStartColumn))
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MyIndex) - mvarStartColumn, MyPoint)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
                 MyData.Data.SetValue(MyValue, MyPoint + 1, MyIndex + 1)
                 MyData.Max = Math.Max(MyData.Max, MyValue)
@@ -290,7 +295,7 @@ Partial Public Class AdomdPivotTable
             Dim MyCaption As String = String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumns(MySeries)))))
             MyLegends.Add(New Cydalio.Olap.Data.PivotGraphLabel(MyCaption, MyColumns(MySeries).ToString(), MySeries + 1))
             For MyPoint As Integer = 0 To MyPoints - 1
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumns(MySeries) - mvarStartColumn, MyPoint), mvarCellSet.Cells(MyColumns(MySeries) - mvarStartColumn))
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MySeries) - mvarStartColumn, MyPoint)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
                 MyData.SetValue(MyValue, MySeries + 1, MyPoint + 1)
                 MyMin = Math.Min(MyMin, MyValue)
@@ -428,7 +433,7 @@ Partial Public Class AdomdPivotTable
         For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
             For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
                 If Not Me.IsCellOfMeasure(MyRow - mvarStartRow, MyColumn - mvarStartColumn, MySegmentation.PivotMeasure) Then Continue For
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn - mvarStartColumn, MyRow - mvarStartRow), mvarCellSet.Cells(MyColumn - mvarStartColumn))
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumn - mvarStartColumn, MyRow - mvarStartRow)
                 If MyCell.Value Is Nothing OrElse Not IsNumeric(MyCell.Value) Then Continue For
                 Dim MySegmentationCell As New AdomdSegmentationCell(MySegmentation, MyRow, MyColumn)
                 MySegmentationCell.Value = CDbl(MyCell.Value)
@@ -470,7 +475,7 @@ Partial Public Class AdomdPivotTable
         For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
             For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
                 If Not Me.IsCellOfMeasure(MyRow - mvarStartRow, MyColumn - mvarStartColumn, MyAnalysis.PivotMeasure) Then Continue For
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn - mvarStartColumn, MyRow - mvarStartRow), mvarCellSet.Cells(MyColumn - mvarStartColumn))
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumn - mvarStartColumn, MyRow - mvarStartRow)
                 If MyCell.Value Is Nothing OrElse Not IsNumeric(MyCell.Value) Then Continue For
                 Dim MyValue As Double = CDbl(MyCell.Value)
                 For Each MyRange As Cydalio.Olap.Data.IDistributionRange In MyAnalysis.Ranges
