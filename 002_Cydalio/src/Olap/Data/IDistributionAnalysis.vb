@@ -104,6 +104,16 @@ Namespace Olap.Data
         ''' <remarks></remarks>
         Function Clone(ByVal MyPivotMeasure As PivotMeasure) As IDistributionAnalysis
 
+        ''' <summary>
+        ''' Returns the descriptive statistics of the measure's values
+        ''' </summary>
+        ReadOnly Property Description As DescriptiveStatistics
+
+        ''' <summary>
+        ''' Returns the measure's values the statistics were taken from
+        ''' </summary>
+        ReadOnly Property DependentVariable As Double()
+
     End Interface
 #End Region
 End Namespace

@@ -1,0 +1,24 @@
+Imports Cydalio.Connectors.Olap
+
+Namespace Olap.Data
+    ' Members of PivotMeasure that its callers (011's segmentation and distribution menus) use and
+    ' that no file holds: here from the data the class already keeps.
+    Partial Public Class PivotMeasure
+
+        ' The cube's measure this pivot measure stands for: its Name is the measure's unique name.
+        Public ReadOnly Property Measure As Measure
+            Get
+                If mvarCube Is Nothing Then Return Nothing
+                Return mvarCube.Measures(mvarName)
+            End Get
+        End Property
+
+        ' Gives the measure its distribution analysis (with the default settings) unless it has one.
+        Public Sub CreateDistributionAnalysis()
+            If mvarDistribution Is Nothing Then
+                mvarDistribution = New DistributionAnalysis(Me)
+            End If
+        End Sub
+
+    End Class
+End Namespace
