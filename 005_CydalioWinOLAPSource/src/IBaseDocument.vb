@@ -25,6 +25,8 @@ Public Interface IBaseDocument
     ReadOnly Property CurrentSheet() As CVReportSheet
     ReadOnly Property Content() As Object
     Property AllowCascading As Boolean
+    ReadOnly Property IsSaved() As Boolean
+    ReadOnly Property DataSource() As Object
     Sub DuplicateSheet()
     Sub NewWindow()
     Sub Save()
