@@ -1,3 +1,4 @@
+' Left out of the build: SolutionClient's registered-object handlers over an objects API that no class holds; nothing attaches them; see README.
 Imports System.Xml
 Imports Cydalio.Common
 Imports Cydalio.Connectors.Olap

@@ -1,3 +1,4 @@
+' Left out of the build: StartPage's drag-drop and node drawing written for another node model; nothing calls or attaches them; see README.
 #Region "Imports"
 
 Imports C1.Win.C1SuperTooltip

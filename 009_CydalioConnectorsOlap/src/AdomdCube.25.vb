@@ -1,3 +1,4 @@
+' Left out of the build: AdomdCube's shared helpers that nothing calls; BuildSearchMdx needs the member-search API of 002's left-out LevelSearch.4, AddMembersRange a Members.Add(Members) that no class has; see README.
 Partial Public Class AdomdCube
     Inherits Cydalio.Connectors.Olap.Cube
 

@@ -1,3 +1,4 @@
+' Left out of the build: Parser's PrepareMdxCrossProductSubcube and GetSelectMdx, written against another parser model; nothing calls them; see README.
 Imports Cydalio.Common.Strings
 
 Namespace OlapParser

@@ -1,3 +1,4 @@
+' Left out of the build: BigInteger: nothing calls it, and about 28 of its internal helpers exist nowhere; see README.
 Namespace Math
 Partial Public Class BigInteger
 

@@ -1,3 +1,4 @@
+' Left out of the build: private MDX helpers of CVMember written for another design of the class (names that exist nowhere); nothing calls them; see README.
 Imports System.Xml.Serialization
 Imports Cydalio.Olap.Data
 Imports Cydalio.OLAP.MDX

@@ -1,3 +1,4 @@
+' Left out of the build: LevelSearch's member-search MDX written against another search API (names that exist nowhere); nothing calls it; see README.
 Imports Cydalio.Common
 Imports System.Reflection.Emit
 Imports Cydalio.Connectors.SqlServer

@@ -1,3 +1,4 @@
+' Left out of the build: MDX builders of PivotData (insert/add dimension, drill down, isolate, remove member) written against another pivot model; nothing calls them; see README.
 Option Strict Off
 Option Explicit On
 

@@ -1,3 +1,4 @@
+' Left out of the build: older PDF/CDF dispatchers of Distribution over names that exist nowhere; nothing calls them (Frequency and the Distributions classes do that work); see README.
 Option Strict On
 Option Explicit On 
 Option Infer Off

@@ -1,3 +1,4 @@
+' Left out of the build: older PDF/CDF dispatchers of Distribution over names that exist nowhere; nothing calls them (Frequency and the Distributions classes do that work); see README.
 Imports System.Math
 Imports Cydalio.Common.Math.Statistics
 
