@@ -20,4 +20,9 @@ Public Enum QueryUsageMode
     ''' <summary>The two modes in which AdomdRankTrendTable.CreateInstance gives a rank trend table.</summary>
     IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
     IndividualRankPeriodTrendOfIndividualPerformanceOfAttribute
+    ''' <summary>The pivot's own mode under the names 011's main window reads for the analysing table and a panel it opens.</summary>
+    Analysis = Pivot
+    USED_BY_ANALYSIS = Pivot
+    ''' <summary>A table that shows a query's result rows (its DataTable) rather than a cell set.</summary>
+    Query = 10
 End Enum
