@@ -186,7 +186,11 @@ Namespace Win.OLAP
 
 #Region " class function "
         Public Overridable Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
-
+            ' Rows and columns change places: the builder swaps its two axes and the query runs again.
+            If MyOperation = PivotTableOperations.ChangeAxis AndAlso Me.ParserBuilder IsNot Nothing AndAlso Me.ParserBuilder.IsChangesAxisEnabled Then
+                Me.ParserBuilder.ChangeAxis()
+                Me.ExecuteQuery(Me.ParserBuilder)
+            End If
         End Sub
 
 #End Region

@@ -4,10 +4,8 @@ Namespace Win.OLAP
 	Partial Public MustInherit Class PivotTable
 		Inherits C1.Win.C1FlexGrid.C1FlexGrid
 
-' Moved out of PivotTable.31.vb: PasteMember and PasteMembers were written against another
-' design of the class (a PivotQueryParser with a Slicer that takes a PivotQuery flag, filters
-' that hold a Member); this class has neither and nothing calls the two methods, so they stay
-' out of the build (README).
+' Moved out of PivotTable.31.vb. The filter members are the parser objects of the builder's
+' filter axis; 011's main window calls these to cascade a picked member to the next panels.
 
         ''' <summary>
         ''' Puts MySource in the slicer for its hierarchy. Only hierarchies in MyHierarchies that
@@ -21,7 +19,7 @@ Namespace Win.OLAP
             If (Me.PivotData Is Nothing) Then Exit Sub
             'the hierarchy
             Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = CType(MySource.Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-            Dim PivotFilters As Cydalio.Olap.Data.PivotFilters = CType(Me.PivotData.PivotFilters, Cydalio.Olap.Data.PivotFilters)
+            Dim PivotFilters As Cydalio.OlapParser.ParserObjects = Me.ParserBuilder.FilterParser.ParserObjects
             Dim MemberList As New List(Of Cydalio.Connectors.Olap.Member)
             'look to where to paste member
             Dim aMember As Cydalio.Connectors.Olap.Member = Nothing
@@ -31,13 +29,13 @@ Namespace Win.OLAP
             If (MyHierarchies IsNot Nothing AndAlso MyHierarchies.Count > 0) Then
                 For Each MyHierarchy In MyHierarchies
                     'look for the member in the filter list
-                    For Each MyFilter As Cydalio.Olap.Data.PivotFilter In PivotFilters
-                        If (String.Equals(MyFilter.Heirarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
+                    For Each MyFilter As Cydalio.OlapParser.ParserObject In PivotFilters
+                        If (MyFilter.ParserHierarchy IsNot Nothing AndAlso String.Equals(MyFilter.ParserHierarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.ServerObject IsNot Nothing) Then
                             'the hierarchy has to be on the same server, database and cube
                             If String.Equals(MyHierarchy.Server.Name.ToUpper, Me.PivotData.Cube.Server.Name.ToUpper) Then
                                 If String.Equals(MyHierarchy.Database.Name.ToUpper, Me.PivotData.Cube.Database.Name.ToUpper) Then
                                     If String.Equals(MyHierarchy.Cube.Name.ToUpper, Me.PivotData.Cube.Name.ToUpper) Then
-                                        aMember = TryCast(MyFilter.Member, Cydalio.Connectors.Olap.Member)
+                                        aMember = TryCast(MyFilter.ServerObject, Cydalio.Connectors.Olap.Member)
                                         If (aMember IsNot Nothing) Then
                                             'add member..
                                             MemberList.Add(aMember)
@@ -63,20 +61,21 @@ Namespace Win.OLAP
                         ' hierarchy gets the pasted member. Every other collected hierarchy falls
                         ' back to its default member, or keeps its current filter member when it
                         ' has no default.
-                        Me.PivotQueryParser.Slicer.RemoveHierarchy(aMember.Hierarchy)
+                        Me.ParserBuilder.FilterParser.RemoveHierarchy(aMember.Hierarchy)
                         If String.Equals(aMember.Hierarchy.UniqueName, MySource.Hierarchy.UniqueName) Then
                             'add member
-                            Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(MySource))
+                            Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(MySource))
                         Else
-                            Dim DefaultMember As Cydalio.Connectors.Olap.Member = CType(aMember.Hierarchy.DefaultMember, Cydalio.Connectors.Olap.Member)
+                            Dim DefaultMember As Cydalio.Connectors.Olap.Member = aMember.Hierarchy.Cube.MemberFromUniqueName(aMember.Hierarchy.DefaultMember)
                             If (DefaultMember IsNot Nothing) Then
-                                Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(DefaultMember))
+                                Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(DefaultMember))
                             Else
-                                Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(aMember))
+                                Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(aMember))
                             End If
                         End If
                     Next
-                    Me.PivotQueryParser.Slicer.PivotQuery = True
+                    Me.ParserBuilder.FilterParser.ExtractParserObjects(Me.ParserBuilder.FilterParser.ParserObjects)
+                    Me.ParserBuilder.FilterParser.PrepareWhereMdx(True)
                     'then rebuild query
                     Dim PivotTableMemberCommand As String = CType(Me.mvarParserBuilder, String)
                     If (Not String.IsNullOrEmpty(PivotTableMemberCommand)) Then
@@ -103,20 +102,20 @@ Namespace Win.OLAP
             If (Me.PivotData Is Nothing) Then Exit Sub
             'the hierarchy
             Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = CType(MySource(0).Hierarchy, Cydalio.Connectors.Olap.Hierarchy)
-            Dim PivotFilters As Cydalio.Olap.Data.PivotFilters = CType(Me.PivotData.PivotFilters, Cydalio.Olap.Data.PivotFilters)
+            Dim PivotFilters As Cydalio.OlapParser.ParserObjects = Me.ParserBuilder.FilterParser.ParserObjects
             Dim MemberList As New List(Of Cydalio.Connectors.Olap.Member)
             'look to where to paste member
             Dim aMember As Cydalio.Connectors.Olap.Member = Nothing
             If (MyHierarchies IsNot Nothing AndAlso MyHierarchies.Count > 0) Then
                 For Each MyHierarchy In MyHierarchies
                     'look for the member in the filter list
-                    For Each MyFilter As Cydalio.Olap.Data.PivotFilter In PivotFilters
-                        If (String.Equals(MyFilter.Heirarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.Member IsNot Nothing) Then
+                    For Each MyFilter As Cydalio.OlapParser.ParserObject In PivotFilters
+                        If (MyFilter.ParserHierarchy IsNot Nothing AndAlso String.Equals(MyFilter.ParserHierarchy.UniqueName, MyHierarchy.UniqueName) AndAlso MyFilter.ServerObject IsNot Nothing) Then
                             'the hierarchy has to be on the same server, database and cube
                             If String.Equals(MyHierarchy.Server.Name.ToUpper, Me.PivotData.Cube.Server.Name.ToUpper) Then
                                 If String.Equals(MyHierarchy.Database.Name.ToUpper, Me.PivotData.Cube.Database.Name.ToUpper) Then
                                     If String.Equals(MyHierarchy.Cube.Name.ToUpper, Me.PivotData.Cube.Name.ToUpper) Then
-                                        aMember = TryCast(MyFilter.Member, Cydalio.Connectors.Olap.Member)
+                                        aMember = TryCast(MyFilter.ServerObject, Cydalio.Connectors.Olap.Member)
                                         If (aMember IsNot Nothing) Then
                                             'add member..
                                             MemberList.Add(aMember)
@@ -133,22 +132,23 @@ Namespace Win.OLAP
             If (MemberList IsNot Nothing AndAlso MemberList.Count > 0) Then
                 Try
                     For Each aMember In MemberList
-                        Me.PivotQueryParser.Slicer.RemoveHierarchy(aMember.Hierarchy)
+                        Me.ParserBuilder.FilterParser.RemoveHierarchy(aMember.Hierarchy)
                         If String.Equals(aMember.Hierarchy.UniqueName, MySource(0).Hierarchy.UniqueName) Then
                             'add members
                             For Each MyMember As Cydalio.Connectors.Olap.Member In MySource
-                                Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
+                                Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
                             Next
                         Else
-                            Dim CurrentParam As Cydalio.Connectors.Olap.Member = CType(aMember.Hierarchy.DefaultMember, Cydalio.Connectors.Olap.Member)
+                            Dim CurrentParam As Cydalio.Connectors.Olap.Member = aMember.Hierarchy.Cube.MemberFromUniqueName(aMember.Hierarchy.DefaultMember)
                             If (CurrentParam IsNot Nothing) Then
-                                Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(CurrentParam))
+                                Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(CurrentParam))
                             Else
-                                Me.PivotQueryParser.Slicer.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(aMember))
+                                Me.ParserBuilder.FilterParser.ParserObjects.Add(New Cydalio.OlapParser.ParserObject(aMember))
                             End If
                         End If
                     Next
-                    Me.PivotQueryParser.Slicer.PivotQuery = True
+                    Me.ParserBuilder.FilterParser.ExtractParserObjects(Me.ParserBuilder.FilterParser.ParserObjects)
+                    Me.ParserBuilder.FilterParser.PrepareWhereMdx(True)
                     'then rebuild query
                     Dim PivotTableMemberCommand As String = CType(Me.mvarParserBuilder, String)
                     If (Not String.IsNullOrEmpty(PivotTableMemberCommand)) Then

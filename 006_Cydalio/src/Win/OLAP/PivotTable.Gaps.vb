@@ -146,5 +146,18 @@ Namespace Win.OLAP
             End Get
         End Property
 
+        ' The table's query is built from the cube's members (a parser builder), so its members can
+        ' be drilled into and the table can connect to its cube again; a free MDX query has none.
+        Public ReadOnly Property IsDrillEnabled() As Boolean
+            Get
+                Return Me.ParserBuilder IsNot Nothing
+            End Get
+        End Property
+
+        ' Connects the table to its own data source's cube again and runs its query there.
+        Public Sub Reconnect()
+            Me.ChangeDataSource(Me.QueryDataSource)
+        End Sub
+
     End Class
 End Namespace
