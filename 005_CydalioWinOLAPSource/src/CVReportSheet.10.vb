@@ -182,8 +182,6 @@ Partial Public MustInherit Class CVReportSheet
         End Select
     End Sub
 
-    Public Overridable Function CanCloseContent() As Boolean
-    End Function
 
 #End Region
 End Class

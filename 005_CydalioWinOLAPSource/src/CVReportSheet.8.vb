@@ -190,24 +190,6 @@ Partial Public MustInherit Class CVReportSheet
     End Sub
 
     ''' <summary>
-    '''  Selected datasource from the project explorer has been dropped
-    ''' </summary>
-    ''' <param name="MyDataObject"></param>
-    ''' <remarks></remarks>
-    Protected Overridable Sub DropItemOnCurrentPanel(ByVal MyDataObject As DataSource)
-
-    End Sub
-
-    ''' <summary>
-    ''' Selected solution file should be loaded 
-    ''' </summary>
-    ''' <param name="MySource"></param>
-    ''' <remarks></remarks>
-    Protected Overridable Sub DropItemOnCurrentPanel(ByVal MySource As SolutionFile)
-
-    End Sub
-
-    ''' <summary>
     ''' Builds a pivot table by executing the parser builder against its data source and places it
     ''' on the current panel. When the gate below passes, it runs completion on the UI thread
     ''' between the Executing and Executed events.
