@@ -126,14 +126,5 @@ Partial Public Class PowerPanels
 
 #End Region
 
-    Private Sub InitialiseStartPage()
-
-        ' Each call creates a new start page and adds it to DockingTabFill.
-        DCStartPage = New DockStartPage(Me)
-        DCStartPage.Text = My.Resources.StartPageCaption
-        DockingTabFill.Controls.Add(DCStartPage)
-        DCStartPage.Show()
-
-    End Sub
 
 End Class

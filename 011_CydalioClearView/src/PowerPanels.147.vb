@@ -191,9 +191,6 @@ Partial Public Class PowerPanels
 		Return My.Resources.PowerPanels.ELEMENT_SHAPE
 	End Function
 
-	Friend Shared Sub ChangeSourceLocalization(ByVal b As Constants.LanguageEnum)
-		Cydalio.Win.OLAP.Source.SourceHelper.ChangeLocalization(b)
-	End Sub
 
 	Friend Shared Function CreateCultureInstance(ByVal b As Constants.LanguageEnum) As Object
 		Return Cydalio.Win.Connection.ConnectonCulture.CreateInstance(b)
@@ -245,12 +242,6 @@ Partial Public Class PowerPanels
 		Return DirectCast(b, PowerPanels).SegmentationExplorer
 	End Function
 
-	''' <summary>
-	''' b must be the SegmentationExplorer instance returned by GetSegmentationExplorer.
-	''' </summary>
-	Friend Shared Sub SetSegmentationExplorerLocalization(ByVal b As Object)
-		DirectCast(b, SegmentationExplorer).SetLocalization()
-	End Sub
 
 	Friend Shared Sub ResetFormLanguage(ByVal b As Object)
 		DirectCast(b, PowerPanels).ResetLanguage()
@@ -517,9 +508,6 @@ Partial Public Class PowerPanels
 		Return DirectCast(b, Cydalio.Win.OLAP.PivotTable).ParserBuilder
 	End Function
 
-	Friend Shared Sub CallPreparePastePanelMenus(ByVal b As Object)
-		DirectCast(b, PowerPanels).PreparePastePanelMenus()
-	End Sub
 
 	''' <summary>
 	''' c must be a String or Nothing. Other types throw before the lookup runs.
