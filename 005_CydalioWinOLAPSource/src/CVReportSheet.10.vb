@@ -171,16 +171,6 @@ Partial Public MustInherit Class CVReportSheet
 
 #Region "IContentForm Members"
 
-    Public Overridable Sub ChangeOrientation()
-        ' Only the vertical and horizontal directions are swapped. Any other direction is left as
-        ' it is.
-        Select Case Me.MainPanel.PanelDirection
-            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
-                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Horizontal
-            Case Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Horizontal
-                Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
-        End Select
-    End Sub
 
 
 #End Region
