@@ -31,24 +31,24 @@ Partial Public Class AdomdPivotTable
           h = CType(MyDataObject, Cydalio.Connectors.Olap.Hierarchy)
 
         Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Level)
-          h = CType(MyDataObject, Cydalio.Connectors.Olap.Level).Parent
+          h = CType(MyDataObject, Cydalio.Connectors.Olap.Level).Hierarchy
 
         Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
-          h = CType(MyDataObject, Cydalio.Connectors.Olap.Member).Parent.Parent
+          h = CType(MyDataObject, Cydalio.Connectors.Olap.Member).Hierarchy
           ' A dropped member, measure or calculated member becomes the filter itself, so the
           ' dialog is skipped.
           pos.Add(New ParserObject(MyDataObject))
 
         Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-          h = CType(MyDataObject, Cydalio.Connectors.Olap.Measure).Parent
+          h = CType(MyDataObject, Cydalio.Connectors.Olap.Measure).Hierarchy
           pos.Add(New ParserObject(MyDataObject))
 
         Case MyDataObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember)
-          h = CType(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).Parent
+          h = CType(MyDataObject, Cydalio.Connectors.Olap.CalculatedMember).Hierarchy
           pos.Add(New ParserObject(MyDataObject))
 
         Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserHierarchy)
-          h = CType(MyDataObject, Cydalio.OlapParser.ParserHierarchy).HierarchyReal
+          h = CType(MyDataObject, Cydalio.OlapParser.ParserHierarchy).Hierarchy
 
         Case MyDataObject.GetType() Is GetType(Cydalio.OlapParser.ParserLevel)
           pl = CType(MyDataObject, ParserLevel)
@@ -56,10 +56,10 @@ Partial Public Class AdomdPivotTable
             Return Nothing
           End If
           ' A parser level with no real level has no hierarchy to filter on.
-          If pl.LevelReal Is Nothing Then
+          If pl.Level Is Nothing Then
             Return Nothing
           End If
-          h = pl.LevelReal.Parent
+          h = pl.Level.Hierarchy
 
       End Select
 
@@ -68,16 +68,15 @@ Partial Public Class AdomdPivotTable
       End If
 
       If pos.Count = 0 Then
-        dialG_ = New DialogSelectFilterMembers(h, Me.ReportLayout, True)
+        dialG_ = New DialogSelectFilterMembers(h, Me.ColorSchema, True)
         Try
           With dialG_
-            .OlapCube = Me.OlapCube
-            .AllowMultiSelect = True
-            .Show()
-            If .DialogResultMembers = System.Windows.Forms.DialogResult.OK Then
+            .MultiSelect = True
+            .ShowDialog()
+            If .DialogOk Then
 
-              ' Selection_ replaces the list outright and may be Nothing, hence the check below.
-              pos = .Selection_
+              ' ParserObjects replaces the list outright and may be Nothing, hence the check below.
+              pos = .ParserObjects
 
             End If
           End With

@@ -415,6 +415,8 @@ Partial Public Class AdomdPivotTable
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
+            Case PivotTableOperations.RemoveFilter
+                Me.RemoveFilter(MyObject)
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select
@@ -489,6 +491,86 @@ Partial Public Class AdomdPivotTable
             Next
         Next
         Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Completed, MyObject)
+    End Sub
+
+#End Region
+
+#Region " Report filters "
+
+    ''' <summary>
+    ''' The report's filters join the table's filter axis: each object whose hierarchy the axis did
+    ''' not filter yet is added (one already filtered keeps its members), and the table runs again
+    ''' when one was added.
+    ''' </summary>
+    Public Overrides Sub AddReportFilters(ByVal MyParserObjects As Cydalio.OlapParser.ParserObjects, Optional ByVal MyReplace As Boolean = False)
+        If MyParserObjects Is Nothing OrElse MyParserObjects.Count <= 0 OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyFilterParser As Cydalio.OlapParser.Parser = mvarParserBuilder.FilterParser
+        Dim MyFiltered As New List(Of String)
+        For Each MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy In MyFilterParser.ParserHierarchies
+            MyFiltered.Add(MyParserHierarchy.UniqueName)
+        Next
+        Dim MyAdded As Boolean = False
+        For Each MyParserObject As Cydalio.OlapParser.ParserObject In MyParserObjects
+            If MyParserObject.ParserHierarchy Is Nothing OrElse MyFiltered.Contains(MyParserObject.ParserHierarchy.UniqueName) Then Continue For
+            MyFilterParser.AddParserObject(MyParserObject)
+            MyAdded = True
+        Next
+        If MyAdded Then Me.ExecuteFilterAxis()
+    End Sub
+
+    ''' <summary>
+    ''' A report filter the table holds (by unique name) takes the given members in its
+    ''' hierarchy's place on the filter axis, and the table runs again.
+    ''' </summary>
+    Public Overrides Sub ReplaceParserFilter(ByRef MySource As Cydalio.OlapParser.ParserFilterMember, ByVal MyParserObjects As Cydalio.OlapParser.ParserObjects)
+        If MySource Is Nothing OrElse MySource.ParserHierarchy Is Nothing OrElse MyParserObjects Is Nothing OrElse MyParserObjects.Count <= 0 OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyFilterParser As Cydalio.OlapParser.Parser = mvarParserBuilder.FilterParser
+        If MyFilterParser.ParserFilterMembers Is Nothing OrElse MyFilterParser.ParserFilterMembers(MySource.UniqueName) Is Nothing Then Exit Sub
+        MyFilterParser.ReplaceHierarchy(MySource.Hierarchy, MyParserObjects)
+        Me.ExecuteFilterAxis()
+    End Sub
+
+    ''' <summary>
+    ''' The members to put in a report filter's place: picked in the filter members dialog of its
+    ''' hierarchy, opened on the member the filter holds; empty when the dialog is cancelled.
+    ''' </summary>
+    Public Overrides Function GetReportFilters(ByRef MyParserFilterMember As Cydalio.OlapParser.ParserFilterMember) As Cydalio.OlapParser.ParserObjects
+        Dim MyResult As New Cydalio.OlapParser.ParserObjects
+        If MyParserFilterMember Is Nothing OrElse MyParserFilterMember.ParserHierarchy Is Nothing OrElse MyParserFilterMember.Hierarchy Is Nothing Then Return MyResult
+        Dim MyMember As Cydalio.Connectors.Olap.Member = Nothing
+        If mvarParserBuilder IsNot Nothing Then
+            For Each MyParserObject As Cydalio.OlapParser.ParserObject In mvarParserBuilder.FilterParser.ParserObjects
+                If TypeOf MyParserObject.ServerObject Is Cydalio.Connectors.Olap.Member AndAlso String.Equals(MyParserObject.UniqueName, MyParserFilterMember.UniqueName, StringComparison.OrdinalIgnoreCase) Then
+                    MyMember = CType(MyParserObject.ServerObject, Cydalio.Connectors.Olap.Member)
+                End If
+            Next
+        End If
+        Using MyDialog As New Cydalio.Win.OLAP.Source.DialogSelectFilterMembers(MyParserFilterMember.Hierarchy, Me.ColorSchema, True)
+            MyDialog.MultiSelect = True
+            MyDialog.Initialise(MyMember)
+            MyDialog.ShowDialog()
+            If MyDialog.DialogOk AndAlso MyDialog.ParserObjects IsNot Nothing Then MyResult = MyDialog.ParserObjects
+        End Using
+        Return MyResult
+    End Function
+
+    ''' <summary>
+    ''' A filter's hierarchy (given itself, or as a filter member) leaves the filter axis, and the
+    ''' table runs again.
+    ''' </summary>
+    Private Sub RemoveFilter(ByVal MyObject As Object)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy)
+        If TypeOf MyObject Is Cydalio.OlapParser.ParserFilterMember Then MyHierarchy = CType(MyObject, Cydalio.OlapParser.ParserFilterMember).Hierarchy
+        If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        mvarParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
+        Me.ExecuteFilterAxis()
+    End Sub
+
+    ''' <summary>The filter axis makes its WHERE clause again, and the table runs the builder's MDX.</summary>
+    Private Sub ExecuteFilterAxis()
+        mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
     End Sub
 
 #End Region
