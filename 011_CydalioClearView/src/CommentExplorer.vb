@@ -185,25 +185,4 @@ Partial Public Class CommentExplorer
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Shows the comments of the given document in the editor.
-    ''' </summary>
-    Friend Sub ShowComments(MyItem As IBaseDocument)
-
-        ' The box is cleared first, so a failed load leaves it empty instead of showing the
-        ' previous document's comment.
-        Me.rtbComments.Text = ""
-        Try
-            Me.CommentRtf = ShowItemComments(MyItem)
-        Catch ex As Exception
-
-            ' A load failure is swallowed here and the editor is left empty.
-            Me.rtbComments.Text = ""
-        End Try
-        ' IsChanged is reset only when the loaded comment has text. An empty comment or a failed
-        ' load leaves the flag as it was.
-        If Not String.IsNullOrEmpty(Me.rtbComments.Text) Then
-            Me.IsChanged = False
-        End If
-    End Sub
 End Class

@@ -193,36 +193,6 @@ Partial Public Class DialogLinkedParameters
 
     End Sub
 
-	''' <summary>
-	''' Returns at the first item with an exact PivotParameter tag of that Name; an empty list gives
-	''' False.
-	''' </summary>
-	Private Function CheckItemExists(ByVal MyId As String) As Boolean
-
-        Dim mvarReturn As Boolean
-		Dim mvarListViewItem As ListViewItem
-
-		If lvList.Items.Count > 0 Then
-
-			For Each mvarListViewItem In lvList.Items
-
-				If mvarListViewItem.Tag IsNot Nothing AndAlso mvarListViewItem.Tag.GetType Is GetType(PivotParameter) Then
-
-					If CType(mvarListViewItem.Tag, PivotParameter).Name = MyId Then
-						mvarReturn = True
-						Return mvarReturn
-					End If
-
-				End If
-
-			Next
-
-		End If
-
-		mvarReturn = False
-        Return mvarReturn
-
-    End Function
 
 	Private Sub AddLinkedParameter(ByRef MyParameter As PivotParameter)
 

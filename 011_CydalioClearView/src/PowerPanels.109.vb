@@ -72,7 +72,7 @@ Partial Public Class PowerPanels
             bPivotTable = pvObj IsNot Nothing
 
             If bPivotTable Then
-                oStyle = pvObj.GetPivotStyle(Me.lblPivotStyle.Tag)
+                oStyle = pvObj.GetSelectedStyle(Me.lblPivotStyle.Tag)
 
                 Return oStyle
             Else

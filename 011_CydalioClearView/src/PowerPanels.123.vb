@@ -136,7 +136,7 @@ Partial Public Class PowerPanels
         ' waiting for initialisation that will not happen.
         If Me.Solution.HasDataSource AndAlso Me.CubeObjectsExplorer.ItemsRequireInitialisation Then
             objSmartPanel = Me.CurrentPanel
-            If Not objSmartPanel Is Nothing AndAlso objSmartPanel.VisibleControls.Count > 0 Then
+            If Not objSmartPanel Is Nothing AndAlso objSmartPanel.Controls.Count > 0 Then
                 ' The first true Case wins, so a missing pivot table falls through to Case Else.
                 Select Case True
                     Case Not Me.PivotTable Is Nothing

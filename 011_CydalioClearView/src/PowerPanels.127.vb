@@ -39,7 +39,7 @@ Partial Public Class PowerPanels
         If bReturn = True Then Exit Sub
         pp = DirectCast(rib.Tag, PivotParameter)
         ' The parameter's Parent must implement IQuery, otherwise the cast throws.
-        bReturn = DirectCast(pp.Parent, IQuery).ChangeValue(pp)
+        bReturn = DirectCast(pp.Query, IQuery).ChangeValue(pp)
     End Sub
 
     Private Sub OnRNBParameterChanged(ByVal MySender As Object, ByVal e As EventArgs)

@@ -128,7 +128,7 @@ Partial Public Class PowerPanels
 
                 ElseIf pivotTbl.QueryUsageMode = QueryUsageMode.Query Then
 
-                    If pivotTbl.DataTable Is Nothing Then
+                    If pivotTbl.GetSmartTableFromCellset(False) Is Nothing Then
                         Exit Sub
                     End If
 
@@ -141,15 +141,15 @@ Partial Public Class PowerPanels
                     Me.SBPanelCube.Text = pivotTbl.QueryDataSource.CubeName
                     Me.SBPanelCube.ToolTip = ""
 
-                    Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pivotTbl.DataTable.Rows.Count.ToString + " ,"
+                    Me.SBPanelInfo.Text = My.Resources.RowsCaption + ": " + pivotTbl.GetSmartTableFromCellset(False).SmartRows.Count.ToString + " ,"
 
                     status = CType(Me.SBPanelInfo, RibbonLabel)
-                    status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pivotTbl.DataTable.Columns.Count.ToString + " ,"
+                    status.Text = status.Text + My.Resources.ColumnsCaption + ": " + pivotTbl.GetSmartTableFromCellset(False).SmartColumns.Count.ToString + " ,"
 
                     status = CType(Me.SBPanelInfo, RibbonLabel)
                     ' Cells are columns times rows of the result table, for example 5 columns and
                     ' 12 rows give 60.
-                    status.Text = status.Text + My.Resources.CellsCaption + ": " + (pivotTbl.DataTable.Columns.Count * pivotTbl.DataTable.Rows.Count).ToString
+                    status.Text = status.Text + My.Resources.CellsCaption + ": " + (pivotTbl.GetSmartTableFromCellset(False).SmartColumns.Count * pivotTbl.GetSmartTableFromCellset(False).SmartRows.Count).ToString
 
                 End If
 
@@ -160,9 +160,9 @@ Partial Public Class PowerPanels
 
                 ' A Server object takes precedence over a Connection. If neither is set, the
                 ' server and database labels keep their placeholders.
-                If Not (sqlTbl.Server Is Nothing) Then
-                    Me.SBPanelServer.Text = sqlTbl.Server.Name
-                    Me.SBPanelDatabase.Text = sqlTbl.Server.Database.Name
+                If Not (sqlTbl.DBDatabase Is Nothing) Then
+                    Me.SBPanelServer.Text = sqlTbl.DBDatabase.Server.Name
+                    Me.SBPanelDatabase.Text = sqlTbl.DBDatabase.Name
                 ElseIf Not (sqlTbl.QueryDataSource Is Nothing) Then
                     Me.SBPanelServer.Text = sqlTbl.QueryDataSource.ServerName
                     Me.SBPanelDatabase.Text = sqlTbl.QueryDataSource.DatabaseName

@@ -65,8 +65,8 @@ Partial Public Class PowerPanels
     Private Sub OnRBSendMailNative(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
-            ' Native mail attaches the document's Source file.
-            Dim MyFileName As String = MyDocument.Source
+            ' Native mail attaches the file the document writes for it.
+            Dim MyFileName As String = CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).GetNativeMailFile()
             If Not String.IsNullOrEmpty(MyFileName) Then
                 Dim MyFileInfo As New System.IO.FileInfo(MyFileName)
                 ' A document that has no file on disk yet sends nothing and shows no message.
@@ -80,8 +80,8 @@ Partial Public Class PowerPanels
     Private Sub OnRBSendMailExcel(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
-            ' Excel mail attaches the pivot table's Filename instead of the document Source.
-            Dim MyFileName As String = CType(MyDocument, IPivotTable).Filename
+            ' Excel mail attaches the workbook the document writes for it.
+            Dim MyFileName As String = CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).GetExcelMailFile()
             If Not String.IsNullOrEmpty(MyFileName) Then
                 Dim MyFileInfo As New System.IO.FileInfo(MyFileName)
                 If MyFileInfo.Exists Then

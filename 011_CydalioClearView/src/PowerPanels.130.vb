@@ -53,7 +53,7 @@ Partial Public Class PowerPanels
             If Not MyTabDocumentInteface Is Nothing Then
                 If MyTabDocumentInteface.IsInterface Then
                     MyDocument = CType(MyTabDocument, IBaseDocumentHelper)
-                    If MyDocument.CheckDataSourceExist(MyCheckDataSource) Then Return True
+                    If CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).IsDocumentWithThisDataSourceOpened(MyCheckDataSource) Then Return True
                 End If
             End If
         Next

@@ -160,7 +160,7 @@ Partial Public Class PowerPanels
           If SelectedParent Is Nothing Then
             Return
           End If
-          SelectedParent.CreateNewReport(SelectedLayout(0), True)
+          CType(SelectedParent, Cydalio.Win.OLAP.Source.CVMultiReport).AddSheet(SelectedLayout(0), True)
         End If
     End Select
   End Sub
@@ -237,7 +237,7 @@ Partial Public Class PowerPanels
   Friend Sub BrowseKPIs() Implements IPowerPanel.BrowseKPIs
     Dim myPivot As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
     ' PivotID is required because the cube and the data source below are both read from it.
-    Dim IsValid As Boolean = myPivot IsNot Nothing AndAlso myPivot.PivotID IsNot Nothing
+    Dim IsValid As Boolean = myPivot IsNot Nothing AndAlso myPivot.PivotData IsNot Nothing
 
     If Not IsValid Then
       Return
@@ -246,7 +246,7 @@ Partial Public Class PowerPanels
     Try
       ' If the cube is of another type, DirectCast throws, and the Catch below ends the call
       ' without opening anything.
-      Dim c As Cydalio.Connectors.Olap.Cube = DirectCast(myPivot.PivotID.Cube, Cydalio.Connectors.Olap.Cube)
+      Dim c As Cydalio.Connectors.Olap.Cube = DirectCast(myPivot.PivotData.Cube, Cydalio.Connectors.Olap.Cube)
 
       If c Is Nothing Then
         Return
@@ -265,11 +265,11 @@ Partial Public Class PowerPanels
       IsDocumentChanged = True
 
       Dim SheetTypes As New ReportSheetTypes()
-      Dim SheetType As New ReportSheetType("Sheet 1", myPivot.PivotID.DataSource.ID)
+      Dim SheetType As New ReportSheetType("Sheet 1", myPivot.PivotData.DataSource.ID)
       Dim rGroup As New ReportGroupType("Group 1")
       ' The report holds one sheet with one group and one OLAP panel, all bound to the active
       ' pivot's ID.
-      Dim r1 As New ReportPanelType(QueryTypeEnum.MDXQuery, myPivot.PivotID, "PowerPanel 1", QueryUsageMode.USED_BY_ANALYSIS)
+      Dim r1 As New ReportPanelType(QueryTypeEnum.MDXQuery, myPivot.PivotData, "PowerPanel 1", QueryUsageMode.USED_BY_ANALYSIS)
 
       rGroup.ReportPanelTypes.Add(r1)
       SheetType.ReportGroupTypes.Add(rGroup)
@@ -283,7 +283,7 @@ Partial Public Class PowerPanels
       Me.DockingTabFill.SelectedTab = myDockDocument
       IsDocumentChanged = False
       ' Called after the tab is added and selected.
-      myDockDocument.Activate()
+      myDockDocument.Select()
     Catch ex As Exception
       ' Continue ..
     End Try

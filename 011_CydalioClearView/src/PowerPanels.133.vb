@@ -138,7 +138,7 @@ Partial Public Class PowerPanels
             ' document's data source. Nothing happens if no type is offered.
             Dim mySpecialSheets As ReportSheetTypes = PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.SingleSheet, myReportSheet.DataSource)
             If mySpecialSheets.Count > 0 Then
-                myReportSheet.CreateNewReportSheet(mySpecialSheets(0), True)
+                CType(myReportSheet, Cydalio.Win.OLAP.Source.CVMultiReport).AddSheet(mySpecialSheets(0), True)
             End If
         End If
     End Sub

@@ -308,7 +308,7 @@ Partial Public Class PowerPanels
 
                 ' Panel rename always targets the first panel of the sheet, not the current
                 ' panel.
-                lsOldName = roBCSysDoc.CurrentSheet.ReportSheet.Panels(0).PanelText
+                lsOldName = roBCSysDoc.CurrentSheet.MainPanel.SmartPanelGroups(0).FirstPanel.CPHeaders(0).Text
 
             Case MySender Is Me.RBRenameSheet
 
@@ -344,7 +344,7 @@ Partial Public Class PowerPanels
 
                     Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
-                        roBCSysDoc.CurrentSheet.ReportSheet.Panels(0).PanelText = lsNewName
+                        roBCSysDoc.CurrentSheet.MainPanel.SmartPanelGroups(0).FirstPanel.CPHeaders(0).Text = lsNewName
 
                     Case MySender Is Me.RBRenameSheet
 

@@ -51,7 +51,7 @@ Partial Public Class PowerPanels
         End If
         ' The cube identifier is set on the builder before it is stored, so the pasted selection
         ' carries the cube it came from.
-        p.CubeID = myPivotTable.CubeID
+        p.CubeID = myPivotTable.QueryDataSource.CubeName
         RBCopyPanelMembers.Tag = New PPCopyPanel(myPanel.ID, p)
         RBPastePanel.Enabled = (Not RBCopyPanel.Tag Is Nothing AndAlso IsCopyPanelPresent())
         RBPastePanelMembers.Enabled = (Not RBCopyPanelMembers.Tag Is Nothing AndAlso IsCopyPanelMembersPresent())

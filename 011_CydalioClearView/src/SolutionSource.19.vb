@@ -100,34 +100,6 @@ Partial Public Class SolutionSource
         Return mySolutionNode
     End Function
 
-    Private Function GetSolutionReportsFolder(ByVal MySolution As Solution) As TreeNode
-        Dim mySolutionNode As TreeNode
-        Dim myReportFolderNode As TreeNode = Nothing
-        Dim CheckSolution As Boolean
-        mySolutionNode = GetSolutionNode(MySolution)
-        CheckSolution = (Not mySolutionNode Is Nothing) AndAlso (Not mySolutionNode.Nodes Is Nothing) AndAlso (mySolutionNode.Nodes.Count > 0)
-        If CheckSolution Then
-            Dim myNode As TreeNode
-            For Each myNode In mySolutionNode.Nodes
-                'Check if data is good
-                Dim CheckItem As Boolean = Not myNode.Tag Is Nothing
-                If CheckItem Then
-                    'Check if item is folder
-                    CheckItem = (myNode.Tag.GetType Is GetType(SolutionFolder))
-                    If (CheckItem) Then
-                        ' Only the first folder of type Reports under the solution is returned;
-                        ' any later one is ignored.
-                        CheckItem = CType(myNode.Tag, SolutionFolder).FolderType = SolutionFolderType.Reports
-                        If CheckItem Then
-                            myReportFolderNode = myNode
-                            Exit For
-                        End If
-                    End If
-                End If
-            Next myNode
-        End If
-        Return myReportFolderNode
-    End Function
 
     Private Function GetSolutionDataSourceClientNode(ByVal MySolution As Solution) As TreeNode
         Dim mySolutionNode As TreeNode
@@ -172,48 +144,6 @@ Partial Public Class SolutionSource
         End If
     End Function
 
-    Friend Function GetSolutionFile(ByVal MySolutionLocation As String, ByVal MySolutionFile As String) As SolutionFile
-        GetSolutionFile = Nothing
-        Dim mySolution As Solution
-        Dim CheckSolution As Boolean = String.IsNullOrEmpty(MySolutionLocation)
-        Dim mySolutionNode As TreeNode
-        If CheckSolution Then
-        ElseIf String.IsNullOrEmpty(MySolutionFile) Then
-        Else
-            ' The solution is looked up by its location string; a Nothing result is handled below
-            ' rather than raised.
-            mySolution = CType(Me.Repository.Solutions.Item(MySolutionLocation), Solution)
-            CheckSolution = mySolution Is Nothing
-            If CheckSolution Then
-                'This can happened when solution db is shifted from home to office
-            Else
-                mySolutionNode = GetSolutionFilesFolder(mySolution)
-                Dim CheckNode As Boolean = mySolutionNode Is Nothing
-                If CheckNode Then
-                    Exit Function
-                ElseIf mySolutionNode.Tag Is Nothing Then
-                ElseIf Not mySolutionNode.Tag.GetType Is GetType(SolutionFolder) Then
-                Else
-                    CheckNode = (Not mySolutionNode.Nodes Is Nothing) AndAlso (mySolutionNode.Nodes.Count > 0)
-                    If Not CheckNode Then
-                        'Solution might be empty without items or no location
-                    Else
-                        'Check if the folder still holds its placeholder node
-                        CheckNode = mySolutionNode.Nodes(0).Name = "_node_Dummy_"
-                        If CheckNode Then
-                            ' The placeholder must be removed before adding real children, or it
-                            ' would stay listed beside them.
-                            mySolutionNode.Nodes.Clear()
-                            ' Subfolders are added before files, so folders are listed above files
-                            ' in the tree.
-                            AddFolderNodes(mySolutionNode)
-                            AddFileNodes(mySolutionNode)
-                        End If
-                    End If
-                End If
-            End If
-        End If
-    End Function
 
     Private Sub OnNewDashboard(ByVal MySender As Object, ByVal e As EventArgs)
         Dim myMenuItem As ToolStripMenuItem

@@ -214,32 +214,6 @@ Partial Public Class SolutionSource
 
 #Region "IToolTipProvider"
 
-  Public ReadOnly Property IsOlapDataSourceDefined() As Boolean
-    Get
-      Dim MyOlap As Boolean
-      Dim MyFileData As DataSource
-      ' False when there is no data source folder or it holds no solutions.
-      If Me.SolutionClient Is Nothing Then
-        MyOlap = False
-      ElseIf Me.SolutionClient.Solutions IsNot Nothing AndAlso Me.SolutionClient.Solutions.Count > 0 Then
-        For Each MySolution As Solution In Me.SolutionClient.Solutions
-          ' Solutions with no data source collection or no items are skipped.
-          If Not (MySolution.DataSourceClient Is Nothing OrElse MySolution.DataSourceClient.DataSources.Count <= 0) Then
-            For Each MyFileData In MySolution.DataSourceClient.DataSources
-              ' The provider comparison ignores case, and the first match ends the search.
-              If UCase(MyFileData.Provider).Equals(UCase("MSOLAP")) Then
-                MyOlap = True
-                Return MyOlap
-              End If
-            Next MyFileData
-          End If
-        Next MySolution
-      Else
-        MyOlap = False
-      End If
-      Return MyOlap
-    End Get
-  End Property
 
 #End Region
 

@@ -546,10 +546,6 @@ Partial Public Class SolutionSource
         DirectCast(dataSource, Cydalio.Solutions.DataSource).Disconnect()
     End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function IsChangeDataSourceOk(ByVal form As Object) As Boolean
-        Return DirectCast(form, FormChangeDataSource).DialogOk
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetFolderSolution(ByVal folder As Object) As Object

@@ -403,7 +403,7 @@ Namespace Global.Cydalio.ClearView
                                         Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Controls(0), PivotTable)
 
                                         If MyCascadePivotTable IsNot Nothing Then
-                                            MyCascadePivotTable.ApplyCascadeMember(MyMember, MyDBHierarchies)
+                                            MyCascadePivotTable.PasteMember(MyMember, MyDBHierarchies)
                                         End If
                                     Next
                                 End If
@@ -445,7 +445,7 @@ Namespace Global.Cydalio.ClearView
                                         Dim MyCascadePivotTable As PivotTable = TryCast(MyCascadePanel.Controls(0), PivotTable)
 
                                         If MyCascadePivotTable IsNot Nothing Then
-                                            MyCascadePivotTable.ApplyCascadeMembers(MyMembers, MyDBHierarchies)
+                                            MyCascadePivotTable.PasteMembers(MyMembers, MyDBHierarchies)
                                         End If
                                     Next
                                 End If

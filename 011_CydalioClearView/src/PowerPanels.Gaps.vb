@@ -1,0 +1,74 @@
+Imports C1.Win.C1FlexGrid
+
+Partial Public Class PowerPanels
+
+    ''' <summary>
+    ''' Shows a selected cell's style in the ribbon's font and colour controls (OnTableCellSelected).
+    ''' mvarStyleFieldChanged is set meanwhile, so the change handlers do not write it back.
+    ''' </summary>
+    Private Sub ShowCellStyle(ByVal MyStyle As CellStyle)
+        If MyStyle Is Nothing Then Exit Sub
+        mvarStyleFieldChanged = True
+        Try
+            RCBFontNames.Text = MyStyle.Font.Name
+            RCBFontSize.Text = CStr(CInt(MyStyle.Font.Size))
+            RBBold.Checked = MyStyle.Font.Bold
+            RBItalic.Checked = MyStyle.Font.Italic
+            RBUnderline.Checked = MyStyle.Font.Underline
+            RBBackColor.Color = MyStyle.BackColor
+            RBForeColor.Color = MyStyle.ForeColor
+            RTBTextEffectFlat.Checked = (MyStyle.TextEffect = TextEffectEnum.Flat)
+            RTBTextEffectInset.Checked = (MyStyle.TextEffect = TextEffectEnum.Inset)
+            RTBTextEffectRaised.Checked = (MyStyle.TextEffect = TextEffectEnum.Raised)
+        Catch ex As Exception
+        End Try
+        mvarStyleFieldChanged = False
+    End Sub
+
+    ''' <summary>
+    ''' The picked pivot table style: its key in Tag, its name in Text (set by the style gallery).
+    ''' </summary>
+    Private ReadOnly lblPivotStyle As New C1.Win.C1Ribbon.RibbonLabel("(none)")
+
+    ''' <summary>
+    ''' The current panel's content control when it takes pivot table styles, else Nothing.
+    ''' </summary>
+    Private ReadOnly Property ActivePivotTableControl As Object
+        Get
+            If Me.CurrentPanel Is Nothing OrElse Me.CurrentPanel.Controls.Count = 0 Then Return Nothing
+            If TypeOf Me.CurrentPanel.Controls(0) Is Cydalio.Win.OLAP.IPivotTableStyle Then Return Me.CurrentPanel.Controls(0)
+            Return Nothing
+        End Get
+    End Property
+
+    Partial Private Class RecentDocumentList
+        Partial Public Class RecentDocumentItem
+            ''' <summary>
+            ''' The item's designer part: it holds no components; the constructor builds the label and pin.
+            ''' </summary>
+            Private Sub InitializeComponent()
+            End Sub
+        End Class
+    End Class
+End Class
+
+''' <summary>
+''' The captions of the status bar's selection figures (OnTableCellSelected).
+''' </summary>
+Friend Module UniversalMessages
+    Friend ReadOnly Property msgAverage As String
+        Get
+            Return "Average"
+        End Get
+    End Property
+    Friend ReadOnly Property msgCount As String
+        Get
+            Return "Count"
+        End Get
+    End Property
+    Friend ReadOnly Property msgSum As String
+        Get
+            Return "Sum"
+        End Get
+    End Property
+End Module
