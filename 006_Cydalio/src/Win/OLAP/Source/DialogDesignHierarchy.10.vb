@@ -11,63 +11,6 @@ Partial Public Class DialogDesignHierarchy
     
     Implements Cydalio.Common.IColorSchema, Cydalio.Common.ISuperToolTip
     
-    ''' <summary>
-    ''' Shows the member search dialog for StartMember and returns the chosen members, or Nothing.
-    ''' </summary>
-    Private Function SelectMemberMembers(ByRef StartMember As Cydalio.Connectors.Olap.Member) As Cydalio.Connectors.Olap.Members
-        
-        Dim SelectOption As Cydalio.Connectors.Olap.FilterOptionEnum
-        
-        Dim DummyMembers As Cydalio.Connectors.Olap.Members
-        
-        Dim OutMembers As Cydalio.Connectors.Olap.Members
-        
-        Dim SearchConditionsLevel As Cydalio.Connectors.Olap.SearchConditions
-        
-        Dim SearchCondistionsMember As Cydalio.Connectors.Olap.SearchConditions
-        
-        Dim HasLookOutMembers As Boolean
-        
-        Dim Index As Integer
-        
-        SelectOption = Cydalio.Connectors.Olap.FilterOptionEnum.SelectNone
-        DummyMembers = Nothing
-        Using Dialog As New DialogSearchMembersComplex(StartMember, Me.omcmbDimensions.Value, False)
-            Dialog.ShowDialog(Me)
-            ' SelectOption stays SelectNone unless the dialog ends with Ok, so a cancelled dialog
-            ' makes this return Nothing.
-            HasLookOutMembers = Dialog.Ok
-            If HasLookOutMembers Then
-                SelectOption = Dialog.FilterModeX
-            End If
-            Index = Dialog.FilterIndex
-            Select Case SelectOption
-                Case Cydalio.Connectors.Olap.FilterOptionEnum.SelectNone
-                    DummyMembers = Nothing
-                Case Cydalio.Connectors.Olap.FilterOptionEnum.SelectChildren
-                    ' SelectChildren loads every child, whatever the count.
-                    DummyMembers = StartMember.Cube.GetChildren(StartMember)
-                Case Cydalio.Connectors.Olap.FilterOptionEnum.SelectInLevel, Cydalio.Connectors.Olap.FilterOptionEnum.SelectStartingWith
-                    SearchConditionsLevel = Dialog.FilterObject
-                    ' Missing or empty conditions return Nothing instead of running a search with
-                    ' no conditions.
-                    HasLookOutMembers = ((SearchConditionsLevel IsNot Nothing) _
-                                AndAlso (SearchConditionsLevel.Count > 0))
-                    If HasLookOutMembers Then
-                        DummyMembers = StartMember.Cube.Search(SearchConditionsLevel)
-                    End If
-                Case Cydalio.Connectors.Olap.FilterOptionEnum.SelectSubTree
-                    SearchCondistionsMember = Dialog.FilterObject
-                    HasLookOutMembers = ((SearchCondistionsMember IsNot Nothing) _
-                                AndAlso (SearchCondistionsMember.Count > 0))
-                    If HasLookOutMembers Then
-                        DummyMembers = StartMember.Cube.Search(SearchCondistionsMember)
-                    End If
-            End Select
-        End Using
-        OutMembers = DummyMembers
-        Return OutMembers
-    End Function
     
     
     ''' <summary>
@@ -124,8 +67,8 @@ Partial Public Class DialogDesignHierarchy
 
         If HasLookOutMembers Then
             For Each Member In Members
-                ' Members with an empty Formula get image 82, and all others get image 84.
-                HasChildren = (Member.Formula = "")
+                ' Members without a formula (Expression) get image 82, calculated ones image 84.
+                HasChildren = String.IsNullOrEmpty(Member.Expression)
                 If HasChildren Then
                     SiblingNode = New System.Windows.Forms.TreeNode(Member.Name, 82, 82)
                 Else
@@ -201,7 +144,7 @@ Partial Public Class DialogDesignHierarchy
             MaxMembersCount = 1000
             HasLookOutMembers = (ParentMember.ChildCount = 1000)
             If HasLookOutMembers Then
-                MaxMembersCount = ParentMember.Cube.GetChildrenCount(ParentMember.UniqueName)
+                MaxMembersCount = ParentMember.Cube.GetTrueChildCount(ParentMember.UniqueName)
                 HasLookOutMembers = (MaxMembersCount = 0)
                 If HasLookOutMembers Then
                     MaxMembersCount = 1000
@@ -211,10 +154,10 @@ Partial Public Class DialogDesignHierarchy
             If HasLookOutMembers Then
                 CalledMembers = Me.SelectMemberMembers(ParentMember)
             Else
-                CalledMembers = ParentMember.Cube.GetChildren(ParentMember)
+                CalledMembers = ParentMember.Cube.Members(ParentMember)
             End If
         Else
-            CalledMembers = ParentMember.Cube.GetChildren(ParentMember)
+            CalledMembers = ParentMember.Cube.Members(ParentMember)
         End If
 
         MyTreeView.BeginUpdate()
@@ -224,7 +167,7 @@ Partial Public Class DialogDesignHierarchy
 
         If HasLookOutMembers Then
             For Each Member In CalledMembers
-                HasChildren = (Member.Formula = "")
+                HasChildren = String.IsNullOrEmpty(Member.Expression)
                 If HasChildren Then
                     ChildNode = New System.Windows.Forms.TreeNode(Member.Name, 82, 82)
                 Else

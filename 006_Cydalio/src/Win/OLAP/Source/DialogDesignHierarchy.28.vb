@@ -20,85 +20,11 @@ Namespace Win.OLAP.Source
 #Region "NodeHitTest"
 
     'Sub-routine identifies the item clicked by the mouse
-    Private Function NodeHitTest(ByVal MyListView As Windows.Forms.ListView, ByVal x As Int32, ByVal y As Int32) As Windows.Forms.ListViewItem
-      ' Returns the item under x, y only when the point also lies inside the rectangle from
-      ' pItemBounds. Otherwise it returns Nothing.
-      Dim ItemClicked As Windows.Forms.ListViewItem
-      Dim NodeReturned As Windows.Forms.ListViewItem
-      ' Stays False when GetItemAt finds no item, so that case returns Nothing.
-      Dim lblnState As Boolean
-
-      'Note: the rectangle returned by ListViewView.GetItemRect(.., ItemBounds)
-      'includes the checkbox and icon. ListViewItem.Bounds() does not. So the
-      'former method is being used and it appears to work well.
-
-      ItemClicked = MyListView.GetItemAt(x, y)
-      If ItemClicked IsNot Nothing Then
-        'pRectangle may NOT extend to the left edge of the 1st column
-        Dim pRectangle As Rectangle = pItemBounds(ItemClicked)
-        ' x and y are used as given, in the same coordinates passed to GetItemAt.
-        Dim pItemLocation As Point = New Point
-        pItemLocation.X = x
-        pItemLocation.Y = y
-        'Check if the point x,y is in the pRectangle
-        lblnState = pRectangle.Contains(pItemLocation)
-      End If
-
-      ' An item found by GetItemAt still counts as a miss when the point falls outside its
-      ' pItemBounds rectangle.
-      If lblnState = True Then
-        'Found it!
-        NodeReturned = ItemClicked
-      Else
-        'No click item selected
-        NodeReturned = Nothing
-      End If
-
-      'Return the Node
-      Return NodeReturned
-    End Function
 
 #End Region
 
 #Region "NodeHitTest Obsolete"
 
-    ''' <summary>
-    ''' Same test as the overload above, applied to FieldsValuesList.
-    ''' </summary>
-    Private Function NodeHitTest(ByVal x As Int32, ByVal y As Int32) As Windows.Forms.ListViewItem
-      Dim ItemClicked As Windows.Forms.ListViewItem
-      Dim NodeReturned As Windows.Forms.ListViewItem
-      ' Stays False when GetItemAt finds no item, so that case returns Nothing.
-      Dim lblnState As Boolean
-
-      'Note: the rectangle returned by ListViewView.GetItemRect(.., ItemBounds)
-      'includes the checkbox and icon. ListViewItem.Bounds() does not. So the
-      'former method is being used and it appears to work well.
-
-      ItemClicked = Me.FieldsValuesList.GetItemAt(x, y)
-      If ItemClicked IsNot Nothing Then
-        'pRectangle may NOT extend to the left edge of the 1st column
-        Dim pRectangle As Rectangle = pItemBounds(ItemClicked)
-        Dim pItemLocation As Point = New Point
-        pItemLocation.X = x
-        pItemLocation.Y = y
-        'Check if the point x,y is in the pRectangle
-        lblnState = pRectangle.Contains(pItemLocation)
-      End If
-
-      ' An item found by GetItemAt still counts as a miss when the point falls outside its
-      ' pItemBounds rectangle.
-      If lblnState = True Then
-        'Found it!
-        NodeReturned = ItemClicked
-      Else
-        'No click item selected
-        NodeReturned = Nothing
-      End If
-
-      'Return the Node
-      Return NodeReturned
-    End Function
 
 #End Region
 
@@ -110,7 +36,7 @@ Namespace Win.OLAP.Source
     ''' Removes every selected item and then renumbers the remaining ones in a single pass.
     ''' mvarFirstPass stays True for the whole change and is cleared in the Finally.
     ''' </summary>
-    Private Sub OnMenuDeleteSelectedItems(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDeleteSelectedItems(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuEditDeleteSelectedItems.Click
       'Delete selected items
 
       'Flag to control special processing the first
@@ -123,15 +49,15 @@ Namespace Win.OLAP.Source
       Try
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Make sure something is selected else canceling won't make
         'any sense.
-        If Me.FieldsValuesList.SelectedItems.Count > 0 Then
+        If Me.lvSelectedMembers.SelectedItems.Count > 0 Then
 
           'You have to do it like this rather than using a For-Next and try
           'delete each item selected since screen updates on the fly and after
@@ -140,16 +66,16 @@ Namespace Win.OLAP.Source
           'continue to process this item until you run out of items to
           'cancel.
 
-          For Each FieldToDelete As ListViewItem In Me.FieldsValuesList.SelectedItems
+          For Each FieldToDelete As ListViewItem In Me.lvSelectedMembers.SelectedItems
 
             'Remove it from the list box and, now,
             'also remove it from the database.
-            Me.FieldsValuesList.Items.Remove(FieldToDelete)
+            Me.lvSelectedMembers.Items.Remove(FieldToDelete)
 
           Next
 
           'Renumber the remaining items
-          ResequenceFieldListOrder(Me, Me.FieldsValuesList)
+          ResequenceFieldListOrder(Me, Me.lvSelectedMembers)
 
         End If
 
@@ -168,7 +94,7 @@ Namespace Win.OLAP.Source
     ''' Removes each checked item. The Finally resets mvarFirstPass and the cursor whether the loop
     ''' finishes, exits early or throws.
     ''' </summary>
-    Private Sub OnMenuDeleteCheckedItems(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDeleteCheckedItems(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditDeleteCheckedItems.Click
       'Delete checked items
 
       Me.mvarFirstPass = True
@@ -178,20 +104,20 @@ Namespace Win.OLAP.Source
 
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Ok find those to delete
         'Check if deleting everything
-        For Each FieldToDelete As ListViewItem In Me.FieldsValuesList.Items
+        For Each FieldToDelete As ListViewItem In Me.lvSelectedMembers.Items
 
           'Is this node selected?
           If FieldToDelete.Checked = True Then
             'Ok delete the sucker
-            Me.FieldsValuesList.Items.Remove(FieldToDelete)
+            Me.lvSelectedMembers.Items.Remove(FieldToDelete)
           End If
 
         Next
@@ -212,7 +138,7 @@ Namespace Win.OLAP.Source
     ''' <summary>
     ''' Same flow as the checked deletion, but it keeps the checked items and removes the rest.
     ''' </summary>
-    Private Sub OnMenuDeleteUnCheckedItems(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDeleteUnCheckedItems(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditDeleteUncheckedItems.Click
       'Delete unchecked items
 
       Me.mvarFirstPass = True
@@ -221,20 +147,20 @@ Namespace Win.OLAP.Source
 
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Ok find those to delete
         'Check if deleting everything
-        For Each FieldToDelete As ListViewItem In Me.FieldsValuesList.Items
+        For Each FieldToDelete As ListViewItem In Me.lvSelectedMembers.Items
 
           'Is this node selected?
           If FieldToDelete.Checked = False Then
             'Ok delete the sucker
-            Me.FieldsValuesList.Items.Remove(FieldToDelete)
+            Me.lvSelectedMembers.Items.Remove(FieldToDelete)
           End If
 
         Next
@@ -255,7 +181,7 @@ Namespace Win.OLAP.Source
     ''' <summary>
     ''' Selects every item. The check state of the items does not change.
     ''' </summary>
-    Private Sub OnMenuSelectAll(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuSelectAll(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditSelectAll.Click
       'Select All
 
       Me.mvarFirstPass = True
@@ -264,14 +190,14 @@ Namespace Win.OLAP.Source
 
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Ok find those to select
-        For Each FieldToCheck As ListViewItem In Me.FieldsValuesList.Items
+        For Each FieldToCheck As ListViewItem In Me.lvSelectedMembers.Items
 
           'Select this item
           FieldToCheck.Selected = True
@@ -294,7 +220,7 @@ Namespace Win.OLAP.Source
     ''' <summary>
     ''' Checks every item through SetListViewNodeCheckState rather than setting Checked directly.
     ''' </summary>
-    Private Sub OnMenuCheckAll(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuCheckAll(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditCheckAll.Click
       'Check all
 
       Me.mvarFirstPass = True
@@ -303,14 +229,14 @@ Namespace Win.OLAP.Source
 
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Process those selected
-        For Each FieldToCheck As ListViewItem In Me.FieldsValuesList.Items
+        For Each FieldToCheck As ListViewItem In Me.lvSelectedMembers.Items
 
           'Mark this field as selected. Note: be careful
           'to check in DrawItem that the check box gets
@@ -336,7 +262,7 @@ Namespace Win.OLAP.Source
     ''' <summary>
     ''' Clears the check on every item through SetListViewNodeCheckState. Selection does not change.
     ''' </summary>
-    Private Sub OnMenuUnCheckAll(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuUnCheckAll(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditUncheckAll.Click
       'Uncheck all
 
       Me.mvarFirstPass = True
@@ -345,14 +271,14 @@ Namespace Win.OLAP.Source
 
         'In case no members or some superstrange reason
         'the containing list box is nothing.
-        If Me.FieldsValuesList.Items Is Nothing Then Exit Try
+        If Me.lvSelectedMembers.Items Is Nothing Then Exit Try
 
         'There are no items in the list so no point in
         'looking for a selected node to delete
-        If Me.FieldsValuesList.Items.Count <= 0 Then Exit Try
+        If Me.lvSelectedMembers.Items.Count <= 0 Then Exit Try
 
         'Process those selected
-        For Each FieldToCheck As ListViewItem In Me.FieldsValuesList.Items
+        For Each FieldToCheck As ListViewItem In Me.lvSelectedMembers.Items
 
           'Mark this field as selected. Note: be careful
           'to check in DrawItem that the check box gets
@@ -413,13 +339,13 @@ Namespace Win.OLAP.Source
       Dim MoveUpOrDown As Boolean
 
       'Can only move one item up at a time
-      If Me.FieldsValuesList.SelectedItems.Count <> 1 Then Exit Sub
+      If Me.lvSelectedMembers.SelectedItems.Count <> 1 Then Exit Sub
 
       'Save the the member to be moved
-      SpareMember = Me.FieldsValuesList.SelectedItems.Item(0).Clone()
+      SpareMember = Me.lvSelectedMembers.SelectedItems.Item(0).Clone()
 
       'Get the start index of the selected member
-      idxStart = Me.FieldsValuesList.SelectedItems.Item(0).Index
+      idxStart = Me.lvSelectedMembers.SelectedItems.Item(0).Index
 
       'Save the direction
       MoveUpOrDown = MoveUp
@@ -428,24 +354,24 @@ Namespace Win.OLAP.Source
       If MoveUpOrDown = True AndAlso idxStart <= 0 Then Exit Sub
 
       'Already at the end of the list
-      If MoveUpOrDown = False AndAlso idxStart >= Me.FieldsValuesList.Items.Count - 1 Then Exit Sub
+      If MoveUpOrDown = False AndAlso idxStart >= Me.lvSelectedMembers.Items.Count - 1 Then Exit Sub
 
       'Delete the member in the current order
-      Me.FieldsValuesList.Items.Remove(Me.FieldsValuesList.SelectedItems.Item(0))
+      Me.lvSelectedMembers.Items.Remove(Me.lvSelectedMembers.SelectedItems.Item(0))
 
       ' Insert positions count on the list as it stands after the removal. With A, B, C and B at
       ' index 1, removing B leaves A, C. Inserting at 2 gives A, C, B (down), and inserting at 0
       ' gives B, A, C (up).
       If MoveUpOrDown = True Then
         'Insert one place higher to move the item up
-        Me.FieldsValuesList.Items.Insert(idxStart - 1, CType(SpareMember, ListViewItem))
+        Me.lvSelectedMembers.Items.Insert(idxStart - 1, CType(SpareMember, ListViewItem))
       Else
         'Insert one place lower to move the item down
-        Me.FieldsValuesList.Items.Insert(idxStart + 1, CType(SpareMember, ListViewItem))
+        Me.lvSelectedMembers.Items.Insert(idxStart + 1, CType(SpareMember, ListViewItem))
       End If
 
       'Re-sequence the list
-      ResequenceFieldListOrder(Me, Me.FieldsValuesList)
+      ResequenceFieldListOrder(Me, Me.lvSelectedMembers)
 
     End Sub
 

@@ -57,10 +57,6 @@ Namespace Win.OLAP.Source
 
             ' This call is required by the Windows Form Designer.
             InitializeComponent()
-            Try
-                InitialiseComponentsColors()
-            Catch ex As Exception
-            End Try
 
             ' Add any initialization after the InitializeComponent() call.
             mvarCaller = MyCaller
@@ -77,15 +73,8 @@ Namespace Win.OLAP.Source
             mvarFirstPass = True
 
             ImageList16 = MyImageList
-            ' MyImageList must not be Nothing and must hold at least nine images, since index 8 is
-            ' read here.
-            PictureBoxOperatorType.Image = ImageList16.Images(8)
 
             InitialiseMenuListViewColumnHeaders()
-
-            ' The menu pane starts collapsed to zero width and hidden.
-            SplitContainerMenu.SplitterDistance = 0
-            SplitContainerMenu.Visible = False
 
             ' With KeyPreview on, the form sees key presses before the focused control does.
             Me.KeyPreview = True

@@ -21,12 +21,13 @@ Partial Public Class DialogDesignHierarchy
         ' Every early Return sits above this line. A Return added between BeginUpdate and
         ' EndUpdate would leave the tree's drawing suspended. The Try blocks below swallow errors
         ' so that EndUpdate is still reached.
-        Me.tvMembers.BeginUpdate()
-        Me.tvMembers.Nodes.Clear()
-        Me.tvMembers.ImageList = ImageList16
+        Me.tvAvailableMembers.BeginUpdate()
+        Me.tvAvailableMembers.Nodes.Clear()
+        Me.tvAvailableMembers.ImageList = ImageList16
+        LoadLevels()
         ' The tree and the list share ImageList16, so an image index means the same picture in
         ' both controls.
-        Me.grdItems.SmallImageList = ImageList16
+        Me.lvSelectedMembers.SmallImageList = ImageList16
 
         ' mvarFirstPass stays True for the whole fill of the tree and the list. It is cleared
         ' before UpdateButtons runs.
@@ -35,15 +36,15 @@ Partial Public Class DialogDesignHierarchy
         ' Parent-child hierarchies load the members of the first dimension in the cube that has a
         ' parent-child hierarchy, which is not necessarily the dimension of mvarHierarchy. Exit
         ' For stops after that one dimension, and the whole tree is expanded.
-        If mvarHierarchy.IsParentChild Then
+        If mvarHierarchy.IsParentChildHierarchy Then
             Try
                 Dim mDimension As Cydalio.Connectors.Olap.Dimension
                 For Each mDimension In mvarHierarchy.Cube.Dimensions
-                    If mDimension.HasParentChildHierarchy Then
+                    If mDimension.Hierarchies.Cast(Of Cydalio.Connectors.Olap.Hierarchy)().Any(Function(h) h.IsParentChildHierarchy) Then
                         LoadDimensionMembers(mDimension)
-                        If Me.tvMembers.Nodes.Count > 0 Then
-                            Me.tvMembers.ExpandAll()
-                            Me.tvMembers.Nodes(0).EnsureVisible()
+                        If Me.tvAvailableMembers.Nodes.Count > 0 Then
+                            Me.tvAvailableMembers.ExpandAll()
+                            Me.tvAvailableMembers.Nodes(0).EnsureVisible()
                         End If
                         Exit For
                     End If
@@ -59,7 +60,7 @@ Partial Public Class DialogDesignHierarchy
                 If mLevel.MemberCount >= mLevel.Hierarchy.MaxMembers Then
                     mLevelMembers = SelectLevelMembers(mLevel)
                 Else
-                    mLevelMembers = CType(mLevel.Connection.GetLevelMembers(mLevel), Cydalio.Connectors.Olap.Members)
+                    mLevelMembers = mLevel.Cube.Members(mLevel)
                 End If
 
                 If Not mLevelMembers Is Nothing AndAlso mLevelMembers.Count > 0 Then
@@ -68,16 +69,16 @@ Partial Public Class DialogDesignHierarchy
 
                         Dim mNode As System.Windows.Forms.TreeNode
 
-                        ' A member with a null or empty ParentUniqueName gets image 82. All other
+                        ' A member of the top level (no parent) gets image 82. All other
                         ' members get image 84.
-                        If String.IsNullOrEmpty(mMember.ParentUniqueName) Then
+                        If mMember.LevelDepth = 0 Then
                             mNode = New System.Windows.Forms.TreeNode(mMember.Name, 82, 82)
                         Else
                             mNode = New System.Windows.Forms.TreeNode(mMember.Name, 84, 84)
                         End If
 
                         mNode.Tag = mMember
-                        Me.tvMembers.Nodes.Add(mNode)
+                        Me.tvAvailableMembers.Nodes.Add(mNode)
 
                         ' This branch runs only when the level has exactly one member, so
                         ' mLevelMembers(0) is the same member as mMember. Its children are loaded
@@ -91,19 +92,19 @@ Partial Public Class DialogDesignHierarchy
                             ' For example, with MaxMembers at 500 and 1000 children, no children
                             ' are loaded, and this node gets no placeholder either.
                             If mLevelMembers(0).ChildCount = 1000 Then
-                                mChildCount = mLevelMembers(0).Connection.GetChildCount(mLevelMembers(0).UniqueName)
+                                mChildCount = mLevelMembers(0).Cube.GetTrueChildCount(mLevelMembers(0).UniqueName)
                                 If mChildCount = 0 Then mChildCount = 1000
                             End If
 
                             If mChildCount <= mLevelMembers(0).Hierarchy.MaxMembers Then
                                 Dim mChildMembers As Cydalio.Connectors.Olap.Members = Nothing
-                                mChildMembers = CType(mLevelMembers(0).Connection.GetChildMembers(mLevelMembers(0)), Cydalio.Connectors.Olap.Members)
+                                mChildMembers = mLevelMembers(0).Cube.Members(mLevelMembers(0))
 
                                 If Not mChildMembers Is Nothing AndAlso mChildMembers.Count > 0 Then
                                     Dim mChildMember As Cydalio.Connectors.Olap.Member
                                     Dim mNodeChild As System.Windows.Forms.TreeNode
                                     For Each mChildMember In mChildMembers
-                                        If mMember.ParentUniqueName = "" Then
+                                        If mMember.LevelDepth = 0 Then
                                             mNodeChild = New System.Windows.Forms.TreeNode(mChildMember.Name, 82, 82)
                                         Else
                                             mNodeChild = New System.Windows.Forms.TreeNode(mChildMember.Name, 84, 84)
@@ -151,15 +152,15 @@ Partial Public Class DialogDesignHierarchy
                                 mItemHierarchy.Text = mHierarchy.Name
                                 mItemHierarchy.Tag = mCVMember
                                 mItemHierarchy.Checked = True
-                                Me.grdItems.Items.Add(mItemHierarchy)
+                                Me.lvSelectedMembers.Items.Add(mItemHierarchy)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Level)
                                 Dim mItemLevel As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
-                                mItemLevel.ImageIndex = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level).Dimension.ImageIndex
+                                mItemLevel.ImageIndex = 58
                                 mItemLevel.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level).Name
                                 mItemLevel.Tag = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Level)
                                 mItemLevel.Checked = True
-                                Me.grdItems.Items.Add(mItemLevel)
+                                Me.lvSelectedMembers.Items.Add(mItemLevel)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
                                 Dim mItemMember As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -167,15 +168,15 @@ Partial Public Class DialogDesignHierarchy
                                 mItemMember.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Member).Name
                                 mItemMember.Tag = mParserObject.ServerObject
                                 mItemMember.Checked = True
-                                Me.grdItems.Items.Add(mItemMember)
+                                Me.lvSelectedMembers.Items.Add(mItemMember)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Olap.Data.PivotMember)
                                 Dim mItemPivot As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
                                 mItemPivot.ImageIndex = 82
-                                mItemPivot.Text = CType(mParserObject.ServerObject, Cydalio.Olap.Data.PivotMember).Name
+                                mItemPivot.Text = CType(mParserObject.ServerObject, Cydalio.Olap.Data.PivotMember).Caption
                                 mItemPivot.Tag = mParserObject.ServerObject
                                 mItemPivot.Checked = True
-                                Me.grdItems.Items.Add(mItemPivot)
+                                Me.lvSelectedMembers.Items.Add(mItemPivot)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
                                 Dim mItemMeasure As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -183,7 +184,7 @@ Partial Public Class DialogDesignHierarchy
                                 mItemMeasure.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.Measure).Name
                                 mItemMeasure.Tag = mParserObject.ServerObject
                                 mItemMeasure.Checked = True
-                                Me.grdItems.Items.Add(mItemMeasure)
+                                Me.lvSelectedMembers.Items.Add(mItemMeasure)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVMember)
                                 Dim mItemMethod As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -191,7 +192,7 @@ Partial Public Class DialogDesignHierarchy
                                 mItemMethod.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVMember).Caption
                                 mItemMethod.Tag = mParserObject.ServerObject
                                 mItemMethod.Checked = True
-                                Me.grdItems.Items.Add(mItemMethod)
+                                Me.lvSelectedMembers.Items.Add(mItemMethod)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVRangeMember)
                                 Dim mItemRange As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -199,7 +200,7 @@ Partial Public Class DialogDesignHierarchy
                                 mItemRange.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVRangeMember).Caption
                                 mItemRange.Tag = mParserObject.ServerObject
                                 mItemRange.Checked = True
-                                Me.grdItems.Items.Add(mItemRange)
+                                Me.lvSelectedMembers.Items.Add(mItemRange)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVTimeMember)
                                 Dim mItemTime As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -207,7 +208,7 @@ Partial Public Class DialogDesignHierarchy
                                 mItemTime.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CVTimeMember).Caption
                                 mItemTime.Tag = mParserObject.ServerObject
                                 mItemTime.Checked = True
-                                Me.grdItems.Items.Add(mItemTime)
+                                Me.lvSelectedMembers.Items.Add(mItemTime)
 
                             ' Calculated members, calculated sets and named sets also become
                             ' checked nodes at the top level of the tree. They are added after the
@@ -218,11 +219,11 @@ Partial Public Class DialogDesignHierarchy
                                 mItemCalcMember.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).Name
                                 mItemCalcMember.Tag = mParserObject.ServerObject
                                 mItemCalcMember.Checked = True
-                                Me.grdItems.Items.Add(mItemCalcMember)
+                                Me.lvSelectedMembers.Items.Add(mItemCalcMember)
                                 Dim mNodeCalcMember As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember).Name, 84, 84)
                                 mNodeCalcMember.Tag = mParserObject.ServerObject
                                 mNodeCalcMember.Checked = True
-                                Me.tvMembers.Nodes.Add(mNodeCalcMember)
+                                Me.tvAvailableMembers.Nodes.Add(mNodeCalcMember)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedSet)
                                 Dim mItemCalcSet As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -230,11 +231,11 @@ Partial Public Class DialogDesignHierarchy
                                 mItemCalcSet.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedSet).Name
                                 mItemCalcSet.Tag = mParserObject.ServerObject
                                 mItemCalcSet.Checked = True
-                                Me.grdItems.Items.Add(mItemCalcSet)
+                                Me.lvSelectedMembers.Items.Add(mItemCalcSet)
                                 Dim mNodeCalcSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedSet).Name, 90, 90)
                                 mNodeCalcSet.Tag = mParserObject.ServerObject
                                 mNodeCalcSet.Checked = True
-                                Me.tvMembers.Nodes.Add(mNodeCalcSet)
+                                Me.tvAvailableMembers.Nodes.Add(mNodeCalcSet)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.NamedSet)
                                 Dim mItemNamedSet As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -242,11 +243,11 @@ Partial Public Class DialogDesignHierarchy
                                 mItemNamedSet.Text = CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.NamedSet).Name
                                 mItemNamedSet.Tag = mParserObject.ServerObject
                                 mItemNamedSet.Checked = True
-                                Me.grdItems.Items.Add(mItemNamedSet)
+                                Me.lvSelectedMembers.Items.Add(mItemNamedSet)
                                 Dim mNodeNamedSet As System.Windows.Forms.TreeNode = New System.Windows.Forms.TreeNode(CType(mParserObject.ServerObject, Cydalio.Connectors.Olap.NamedSet).Name, 90, 90)
                                 mNodeNamedSet.Tag = mParserObject.ServerObject
                                 mNodeNamedSet.Checked = True
-                                Me.tvMembers.Nodes.Add(mNodeNamedSet)
+                                Me.tvAvailableMembers.Nodes.Add(mNodeNamedSet)
 
                             Case mParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CVMdxMember)
                                 Dim mItemMDX As System.Windows.Forms.ListViewItem = New System.Windows.Forms.ListViewItem
@@ -256,7 +257,7 @@ Partial Public Class DialogDesignHierarchy
                                 mItemMDX.Text = "MDX"
                                 mItemMDX.Tag = mParserObject.ServerObject
                                 mItemMDX.Checked = True
-                                Me.grdItems.Items.Add(mItemMDX)
+                                Me.lvSelectedMembers.Items.Add(mItemMDX)
 
                         End Select
                     End If
@@ -265,11 +266,11 @@ Partial Public Class DialogDesignHierarchy
         Catch ex As Exception
         End Try
 
-        Me.tvMembers.EndUpdate()
+        Me.tvAvailableMembers.EndUpdate()
 
         ' This runs only after EndUpdate and after both the tree and grdItems are filled.
         ' Parent-child hierarchies skip it.
-        If Not mvarHierarchy.IsParentChild Then
+        If Not mvarHierarchy.IsParentChildHierarchy Then
             CheckSelectedMembers()
         End If
 
