@@ -35,8 +35,8 @@ Partial Public Class PowerPanels
                 If myQuery IsNot Nothing Then
                     ' The cube dialog starts from the current pivot table's client, so it
                     ' opens on that pivot's connection.
-                    myClient = CType(myQuery.DataSource.DataSourceClient, DataSourceClient)
-                    Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
+                    myClient = CType(myQuery.QueryDataSource.DataSourceClient, DataSourceClient)
+                    Using myDialog As New Cydalio.Win.Connection.DialogCubeConnection(myClient, Me.ImageList16, Me.ColorSchema)
                         myDialog.ShowDialog(Me)
                         If myDialog.DialogOk AndAlso myDialog.DataSource IsNot Nothing Then
                             MyDataSource = CType(myDialog.DataSource, DataSource)
@@ -54,8 +54,8 @@ Partial Public Class PowerPanels
                 If mySourceQuery IsNot Nothing Then
                     ' The SQL form is seeded the same way, from the current pivot table's
                     ' client.
-                    myClient = CType(mySourceQuery.DataSource.DataSourceClient, DataSourceClient)
-                    Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, CType(mImages, ImageList), Me.ColorSchema)
+                    myClient = CType(mySourceQuery.QueryDataSource.DataSourceClient, DataSourceClient)
+                    Using myConnection As New Cydalio.Win.Connection.FormSQLConnection(myClient, Me.ImageList16, Me.ColorSchema)
                         myConnection.ShowDialog(Me)
                         If myConnection.DialogOk AndAlso myConnection.DataSource IsNot Nothing Then
                             MyDataSource = CType(myConnection.DataSource, DataSource)
@@ -126,7 +126,7 @@ Partial Public Class PowerPanels
             ' The link holds only the parameter's name, and later lookups match on that name.
             myActiveDocument.LinkedParameters.Add(New LinkedParameter(myPivotParameter.Name))
             ' Refresh so the ribbon reflects the new link.
-            Me.UpdateParameterButtons()
+            Me.ShowParametersStrip(False)
         End If
 
     End Sub
@@ -169,7 +169,7 @@ Partial Public Class PowerPanels
                 myDialog.InitialiseControls(myPivotParameter)
                 myDialog.ShowDialog(Me)
                 If myDialog.DialogOk Then
-                    myResult = CType(myDialog.SelectedParameters, LinkedParameters)
+                    myResult = CType(myDialog.LinkedParameters, LinkedParameters)
                 End If
             End Using
 
@@ -179,7 +179,7 @@ Partial Public Class PowerPanels
                 For Each myParameter As LinkedParameter In myActivedocument.LinkedParameters
                     ' The comparison is ordinal and case-sensitive. Every entry with this name
                     ' receives the selection, not only the first.
-                    If String.Equals(myPivotParameter.Name, myParameter.Name) Then
+                    If String.Equals(myPivotParameter.Name, myParameter.ID) Then
                         ' The selection replaces the old children rather than merging with
                         ' them.
                         If myParameter.LinkedParameters.Count > 0 Then myParameter.LinkedParameters.Clear()
@@ -187,13 +187,13 @@ Partial Public Class PowerPanels
                         For Each myChild As LinkedParameter In myResult
                             ' Fresh entries copy only the name, so children of the selected
                             ' items are not carried over.
-                            myParameter.LinkedParameters.Add(New LinkedParameter(myChild.Name))
+                            myParameter.LinkedParameters.Add(New LinkedParameter(myChild.ID))
                         Next
                     End If
                 Next
 
                 ' The buttons are refreshed only when links were actually replaced.
-                Me.UpdateParameterButtons()
+                Me.ShowParametersStrip(False)
             End If
         End If
 

@@ -31,7 +31,7 @@ Partial Public Class PowerPanels
 
             Dim S As String
 
-            S = CType(MyParameter.Caption, String)
+            S = CType(MyParameter.Prompt, String)
             ' Captions over 20 characters are cut to 20 and followed by "...". A 25-character
             ' caption therefore shows 23 characters.
             If S.Length > 20 Then
@@ -54,7 +54,7 @@ Partial Public Class PowerPanels
             End If
 
             Select Case CType(MyParameter.Type, PivotParameterTypeEnum)
-                Case PivotParameterTypeEnum.stringType
+                Case PivotParameterTypeEnum.ParamString
                     Dim RB As CVRibbonButton
                     RB = New CVRibbonButton("...")
                     AddHandler RB.Click, AddressOf Me.OnMenuParameterChangeValue
@@ -66,7 +66,7 @@ Partial Public Class PowerPanels
                     TB.Items.Add(RTB)
                     TB.Items.Add(RB)
 
-                Case PivotParameterTypeEnum.intType
+                Case PivotParameterTypeEnum.ParamLong
                     Dim N1 As New C1.Win.C1Ribbon.RibbonNumericBox
                     N1.TextBoxWidth = 120
                     N1.TextAlign = HorizontalAlignment.Center
@@ -82,7 +82,7 @@ Partial Public Class PowerPanels
                     TB.Items.Add(N1)
                     AddHandler N1.ValueChanged, AddressOf Me.OnRNBParameterChanged
 
-                Case PivotParameterTypeEnum.numericType
+                Case PivotParameterTypeEnum.ParamDouble
                     Dim N2 As New C1.Win.C1Ribbon.RibbonNumericBox
                     N2.TextBoxWidth = 120
                     N2.TextAlign = HorizontalAlignment.Center
@@ -97,7 +97,7 @@ Partial Public Class PowerPanels
                     TB.Items.Add(N2)
                     AddHandler N2.ValueChanged, AddressOf Me.OnRNBParameterChanged
 
-                Case PivotParameterTypeEnum.dateType
+                Case PivotParameterTypeEnum.ParamDate
                     Dim RDT As New C1.Win.C1Ribbon.RibbonDatePicker
                     RDT.Tag = MyParameter
                     RDT.Text = ""
@@ -109,7 +109,7 @@ Partial Public Class PowerPanels
                     ' OnDateParameterChanged.
                     AddHandler RDT.ValueChanged, AddressOf Me.OnDateParameterChanged
 
-                Case PivotParameterTypeEnum.timeType
+                Case PivotParameterTypeEnum.ParamTime
                     Dim RT As New C1.Win.C1Ribbon.RibbonTimePicker
                     RT.Tag = MyParameter
                     RT.Text = ""
@@ -118,7 +118,7 @@ Partial Public Class PowerPanels
                     TB.Items.Add(RT)
                     AddHandler RT.ValueChanged, AddressOf Me.OnTimeParameterChanged
 
-                Case PivotParameterTypeEnum.booleanType
+                Case PivotParameterTypeEnum.ParamBoolean
                     Dim RCB As New C1.Win.C1Ribbon.RibbonComboBox
                     RCB.Items.Add(New CVRibbonButton("TRUE"))
                     RCB.Items.Add(New CVRibbonButton("FALSE"))
@@ -131,7 +131,7 @@ Partial Public Class PowerPanels
                     TB.Items.Add(RL)
                     TB.Items.Add(RCB)
 
-                Case PivotParameterTypeEnum.operatorType
+                Case PivotParameterTypeEnum.ParamLogicalOperator
                     Dim RCB2 As New C1.Win.C1Ribbon.RibbonComboBox
                     RCB2.Items.Add(New CVRibbonButton("<"))
                     RCB2.Items.Add(New CVRibbonButton("<="))
@@ -233,7 +233,7 @@ Partial Public Class PowerPanels
                     MRB.Items.Add(RTBRemoveMenuRibbonItem)
 
                     ' Linking is disabled when the parameter is already in the linked area.
-                    RTBLinkedMenuRibbonItem.Enabled = Not IsLinkedParameter(MyParameter.Name)
+                    RTBLinkedMenuRibbonItem.Enabled = Not IsParameterInLinkedList(MyParameter.Name)
 
                     RTBLinkedMenuRibbonItem.Tag = MyParameter
                     RTBMenuRibbonItem.Tag = MyParameter

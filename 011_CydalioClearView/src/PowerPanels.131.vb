@@ -265,7 +265,7 @@ Partial Public Class PowerPanels
       IsDocumentChanged = True
 
       Dim SheetTypes As New ReportSheetTypes()
-      Dim SheetType As New ReportSheetType("Sheet 1", myPivot.PivotData.DataSource.ID)
+      Dim SheetType As New ReportSheetType("Sheet 1", myPivot.QueryDataSource.DataSourceID)
       Dim rGroup As New ReportGroupType("Group 1")
       ' The report holds one sheet with one group and one OLAP panel, all bound to the active
       ' pivot's ID.

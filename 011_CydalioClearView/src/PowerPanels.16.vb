@@ -23,7 +23,7 @@ Partial Public Class PowerPanels
                 Return Nothing
             End If
 
-            If MyDistributionAnalysis.Cube.MeasureCount <= 0 Then
+            If MyDistributionAnalysis.MeasureCount <= 0 Then
                 Return Nothing
             End If
 

@@ -17,7 +17,7 @@ Partial Public Class PowerPanels
         If MySender Is Nothing Then Exit Sub
         Dim MyActivePivot As PivotGraph = CType(Me.PivotGraph, PivotGraph)
         If MyActivePivot Is Nothing Then Exit Sub
-        MyActivePivot.Graph.LegendTitle.Text = ""
+        MyActivePivot.Legend.Text = ""
 
     End Sub
 

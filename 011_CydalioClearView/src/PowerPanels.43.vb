@@ -31,51 +31,13 @@ Partial Public Class PowerPanels
                 Next
             End If
 
-            If Not oGraph.Chart3D Is Nothing Then oGraph.Chart3D.ChartArea.Style.Opacity = CDbl(RNBGraph2DAlpha.Value)
+            If Not Me.PivotGraph3D Is Nothing Then Me.PivotGraph3D.Chart3D.ChartArea.Style.Opacity = CDbl(RNBGraph2DAlpha.Value)
         Catch ex As Exception
         End Try
 
         mvarFiregraph = False
     End Sub
 
-    ''' <summary>
-    ''' Applies a rotation slider to the graph settings and the 3-D chart. Unlike the fill and
-    ''' effect handlers, it does not check mvarFiregraph.
-    ''' </summary>
-    Private Sub OnGraph3DEffects(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim oGraph As PivotGraph
-
-        If mvarFirstPass = True Then Exit Sub
-        If MySender Is Nothing Then Exit Sub
-
-        oGraph = CType(Me.PivotGraph, PivotGraph)
-        If oGraph Is Nothing Then Exit Sub
-
-        ' Pie charts ignore all rotation input; the stored settings are left unchanged too.
-        If oGraph.ChartGroups.Group0.ChartType = Chart2DTypeEnum.Pie Then Exit Sub
-
-        ' Select Case True runs the first case whose sender matches by reference. Any other sender
-        ' changes no setting but still reapplies the stored rotation below.
-        Select Case True
-            Case MySender Is Me.rnbRotationX
-                Me.PivotGraph.Settings.Chart3D.View.RotationX = CInt(rnbRotationX.Value)
-            Case MySender Is Me.rnbRotationY
-                Me.PivotGraph.Settings.Chart3D.View.RotationY = CInt(rnbRotationY.Value)
-            Case MySender Is Me.rnbRotationZ
-                Me.PivotGraph.Settings.Chart3D.View.RotationZ = CInt(rnbRotationZ.Value)
-        End Select
-
-        ' All three stored angles are copied, so the live 3-D view always matches the settings,
-        ' not just the changed axis.
-        If Not oGraph.Chart3D Is Nothing Then
-            Try
-                oGraph.Chart3D.ChartArea.View.RotationX = oGraph.Settings.Chart3D.View.RotationX
-                oGraph.Chart3D.ChartArea.View.RotationY = oGraph.Settings.Chart3D.View.RotationY
-                oGraph.Chart3D.ChartArea.View.RotationZ = oGraph.Settings.Chart3D.View.RotationZ
-            Catch ex As Exception
-            End Try
-        End If
-    End Sub
 
     Private Sub OnRCBVisualEffectsEnable(ByVal MySender As Object, ByVal e As EventArgs)
         Dim oGraph As PivotGraph

@@ -93,14 +93,13 @@ Partial Public Class PowerPanels
         MenuNewWindow = New ToolStripMenuItem(Messages.EngMsg(343))
         Me.ContextMenuStrip.Items.Add(MenuNewWindow)
 
-        ' The caption is copied once from the tab's current text, so later renames of the tab do
-        ' not reach the menu; the keyed tab must exist or .Tab fails.
-        MenuNewWindowInSheet = New ToolStripMenuItem(C1TabPanels.TabItems("ReportingTab_Panel").Tab.Text)
+        ' The captions are those of the reporting tab's sheet and report panels ("Sheet", "Report").
+        MenuNewWindowInSheet = New ToolStripMenuItem("Sheet")
         MenuNewWindow.DropDownItems.Add(MenuNewWindowInSheet)
 
         ' The label joins two tab captions with a space, so captions "Report" and "Sheet" give
         ' "Report Sheet".
-        MenuNewWindowInReport = New ToolStripMenuItem(C1TabPanels.TabItems("ReportingTab_ReportPanel").Tab.Text & " " & C1TabPanels.TabItems("ReportingTab_Panel").Tab.Text)
+        MenuNewWindowInReport = New ToolStripMenuItem("Report" & " " & "Sheet")
         MenuNewWindow.DropDownItems.Add(MenuNewWindowInReport)
 
         MenuNewWindowInWindow = New ToolStripMenuItem(Messages.EngMsg(440))

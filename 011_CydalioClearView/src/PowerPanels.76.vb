@@ -26,7 +26,7 @@ Partial Public Class PowerPanels
 
         ' Nothing when there is no current panel; the swap is then skipped.
         If pivTable Is Nothing Then Exit Sub
-        pivTable.DoThisOperation(PivotTableOperations.Swap)
+        pivTable.DoThisOperation(PivotTableOperations.ChangeAxis, Nothing)
     End Sub
 
 #End Region

@@ -62,7 +62,7 @@ Partial Public Class PowerPanels
         ' A cancelled dialog, or a choice without a connection, leaves the pivot table on its
         ' current source.
         If ObjectDataSource Is Nothing Then Exit Sub
-        If ObjectDataSource.Connection Is Nothing Then Exit Sub
+        If ObjectDataSource.Cube Is Nothing Then Exit Sub
 
         PivotTable.ChangeDataSource(ObjectDataSource)
 
@@ -92,9 +92,9 @@ Partial Public Class PowerPanels
             PowerMDXDesigner.ShowDialog(Me)
 
             If PowerMDXDesigner.DialogOk Then
-                ' The MDX is read before disposal, and the pivot table is re-rendered only when
+                ' The designed query is read before disposal, and the pivot table is re-rendered only when
                 ' the designer was accepted.
-                PivotTable.ExecuteQuery(PowerMDXDesigner.MDX)
+                PivotTable.ExecuteQuery(PowerMDXDesigner.ParserBuilder)
             End If
 
         Finally

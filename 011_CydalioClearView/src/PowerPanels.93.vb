@@ -84,7 +84,7 @@ Partial Public Class PowerPanels
 
             ' With no report sheet open, there is no segmentation control.
             If FNothing Then Return Nothing
-            Return MyCVReportSheet.C1AnalysisSegContainer
+            Return MyCVReportSheet.SegmentationControl
         End Get
     End Property
 

@@ -88,13 +88,13 @@ Partial Public Class PowerPanels
                     myPivotGraphSetting = DirectCast(PivotGraphSetting(myPivotGraph.Type), PivotGraphSetting)
                 End If
                 '>Display a pivot graph here based on the result in segmentation.
-                myPivot = DirectCast(MySender.CreatePivotGraph(myPivotGraphSetting, myPivotGraph), PivotGraph)
+                myPivot = DirectCast(MySender.GetPivotGraph(myPivotGraphSetting, myPivotGraph), PivotGraph)
                 If Not myPivot Is Nothing Then
                     ' The graph is given its panel and added to the viewer between BeginInit and
                     ' EndInit.
                     myPivot.BeginInit()
-                    myPivot.Panel = myPanel
-                    myPanel.Viewer.Add(myPivot)
+                    myPivot.SetOwnerPanel(myPanel)
+                    myPanel.Controls.Add(myPivot)
                     myPivot.EndInit()
                 End If
         End Select

@@ -72,3 +72,14 @@ Friend Module UniversalMessages
         End Get
     End Property
 End Module
+
+''' <summary>
+''' The numbered message table the panel header menus read their first captions from. No file
+''' holds its texts: each number gives an empty caption, which PreparePanelHeaderMenus then
+''' replaces from My.Resources.
+''' </summary>
+Friend Module Messages
+    Friend Function EngMsg(ByVal MyNumber As Integer) As String
+        Return String.Empty
+    End Function
+End Module

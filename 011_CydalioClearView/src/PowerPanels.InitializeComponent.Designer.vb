@@ -3202,7 +3202,6 @@ Partial Class PowerPanels
         Me.rnbRotationX.Name = "rnbRotationX"
         Me.rnbRotationX.Text = "Rotation X"
         Me.RGGraph3DProjections.Items.Add(Me.rnbRotationX)
-        AddHandler Me.rnbRotationX.ValueChanged, AddressOf Me.OnGraph3DEffects
         '
         'rnbRotationY
         '
@@ -3210,7 +3209,6 @@ Partial Class PowerPanels
         Me.rnbRotationY.Name = "rnbRotationY"
         Me.rnbRotationY.Text = "Rotation Y"
         Me.RGGraph3DProjections.Items.Add(Me.rnbRotationY)
-        AddHandler Me.rnbRotationY.ValueChanged, AddressOf Me.OnGraph3DEffects
         '
         'rnbRotationZ
         '
@@ -3218,7 +3216,6 @@ Partial Class PowerPanels
         Me.rnbRotationZ.Name = "rnbRotationZ"
         Me.rnbRotationZ.Text = "Rotation Z"
         Me.RGGraph3DProjections.Items.Add(Me.rnbRotationZ)
-        AddHandler Me.rnbRotationZ.ValueChanged, AddressOf Me.OnGraph3DEffects
         ' The explorer buttons whose large images PrepareIcons32 collects (blank placeholders).
         Me.RBDistributionExplorer = New C1.Win.C1Ribbon.RibbonSplitButton()
         Me.RBDistributionExplorer.Name = "RBDistributionExplorer"
