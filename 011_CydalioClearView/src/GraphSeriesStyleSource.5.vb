@@ -21,33 +21,7 @@ Partial Public Class GraphSeriesStyleSource
 		End Try
 	End Sub
 
-	Private Sub ApplySeriesChanges()
-		If SeriesStyle Is Nothing OrElse SelectedGraph Is Nothing Then Exit Sub
 
-		' Raising the flag makes the change handlers here exit early, so any events fired
-		' while every series is restyled don't apply the style again.
-		mvarFirstPass = True
-		SelectedGraph.ApplySeriesStyleToAll(SeriesStyle, _
-		ICHType.Checked, _
-		ICHGradient.Checked, _
-		ICHHatch.Checked, _
-		ICHPattern.Checked, _
-		ICHThickness.Checked, _
-		ICHShape.Checked, _
-		ICHSize.Checked)
-		mvarFirstPass = False
-	End Sub
-
-	Private Sub INBThickness_ValueChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-		If MySender Is Nothing OrElse SeriesStyle Is Nothing OrElse mvarFirstPass Then Exit Sub
-
-		' Both box values are copied, so the style matches both boxes whichever one changed.
-		SeriesStyle.Thickness = CInt(INBThickness.Value)
-		SeriesStyle.SymbolSize = CInt(INBSymbolSize.Value)
-
-		'just a quick addition to get the thickness change applied to the series.
-		ApplySeriesChanges()
-	End Sub
 
 	Private Sub ButtonDisplayMore_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 		Dim xase As System.Collections.Generic.List(Of PivotGraphSeries) = Nothing

@@ -19,10 +19,6 @@ Partial Public Class GraphSeriesStyleSource
         Return DirectCast(series, PivotGraphSeries).SymbolColor
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function GetShape(ByVal series As Object) As Integer
-        Return DirectCast(series, PivotGraphSeries).Shape
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetSize(ByVal series As Object) As Integer
@@ -70,55 +66,19 @@ Partial Public Class GraphSeriesStyleSource
         Return DirectCast(dialog, ColorDialog).Color
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetFillColor1(ByVal series As Object, ByVal value As Color)
-        DirectCast(series, PivotGraphSeries).FillColor1 = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetLineColor(ByVal series As Object, ByVal value As Color)
-        DirectCast(series, PivotGraphSeries).LineColor = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetFillColor2(ByVal series As Object, ByVal value As Color)
-        DirectCast(series, PivotGraphSeries).FillColor2 = value
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub SetSymbolColor(ByVal series As Object, ByVal value As Color)
         DirectCast(series, PivotGraphSeries).SymbolColor = value
     End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallApplySeriesChanges(ByVal source As Object)
-        DirectCast(source, GraphSeriesStyleSource).ApplySeriesChanges()
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetType(ByVal series As Object, ByVal value As Integer)
-        DirectCast(series, PivotGraphSeries).Type = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetGradient(ByVal series As Object, ByVal value As Integer)
-        DirectCast(series, PivotGraphSeries).Gradient = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetHatch(ByVal series As Object, ByVal value As Integer)
-        DirectCast(series, PivotGraphSeries).Hatch = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetPattern(ByVal series As Object, ByVal value As Integer)
-        DirectCast(series, PivotGraphSeries).Pattern = value
-    End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub SetShape(ByVal series As Object, ByVal value As Integer)
-        DirectCast(series, PivotGraphSeries).Shape = value
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub SetDisplay(ByVal series As Object, ByVal value As Integer)
@@ -165,10 +125,6 @@ Partial Public Class GraphSeriesStyleSource
         DirectCast(series, PivotGraphSeries).Size = value
     End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallInitialise(ByVal dialog As Object)
-        DirectCast(dialog, DialogSelectPivotGraphSeries).Initialise()
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function ShowFormDialog(ByVal form As Object, ByVal owner As Object) As DialogResult
@@ -177,12 +133,6 @@ Partial Public Class GraphSeriesStyleSource
         Return DirectCast(form, Form).ShowDialog(DirectCast(owner, IWin32Window))
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function GetDialogOk(ByVal dialog As Object) As Boolean
-        ' DialogOk is read from the dialog object, so it must still be referenced after
-        ' ShowDialog returns.
-        Return DirectCast(dialog, DialogSelectPivotGraphSeries).DialogOk
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetSeriesCount(ByVal seriesList As Object) As Integer

@@ -61,7 +61,7 @@ Public Class GraphStylesExplorer
             ' Maps the scheme value to an input panel style. Both 0 and 7 give Office2007Blue, and
             ' a value outside 0 to 7 leaves the current style unchanged. The same mapping appears
             ' six times in this class, so a change to it must be made in every copy.
-            Select Case MyValue
+            Select Case CInt(MyValue)
                 Case 0, 7
                     Me.GraphStyleSource.MainInputPanel.VisualStyle = C1.Win.C1InputPanel.VisualStyle.Office2007Blue
                 Case 1
@@ -82,7 +82,7 @@ Public Class GraphStylesExplorer
         ' -> Graph Series Style Source
         myBoolean = Me.GraphSeriesStyleSource IsNot Nothing
         If myBoolean Then
-            Select Case MyValue
+            Select Case CInt(MyValue)
                 Case 0, 7
                     Me.GraphSeriesStyleSource.MainInputPanel.VisualStyle = C1.Win.C1InputPanel.VisualStyle.Office2007Blue
                 Case 1
@@ -103,7 +103,7 @@ Public Class GraphStylesExplorer
         ' -> Graph Options Souce
         myBoolean = Me.GraphOptionsSource IsNot Nothing
         If myBoolean Then
-            Select Case MyValue
+            Select Case CInt(MyValue)
                 Case 0, 7
                     Me.GraphOptionsSource.MainInputPanel.VisualStyle = C1.Win.C1InputPanel.VisualStyle.Office2007Blue
                 Case 1
