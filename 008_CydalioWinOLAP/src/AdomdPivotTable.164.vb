@@ -46,26 +46,21 @@ Partial Public Class AdomdPivotTable
         Dim MyAdomdCell As Microsoft.AnalysisServices.AdomdClient.Cell
         Dim MyCell As StaticCell
 
-        MyObject = GetAdomdCellValue(MyRow, MyCol)
+        MyObject = Me.GetUserData(MyRow, MyCol)
 
         If MyObject Is Nothing Then
             Return String.Empty
         End If
 
-        MyMeasure = CType(GetCellValue(MyRow, MyCol), PivotMeasure)
+        MyMeasure = Me.GetPivotMeasure(MyRow, MyCol)
 
         If MyMeasure Is Nothing Then
             Return String.Empty
         End If
 
-        ' The measure's own format wins over any cell format, FormatString before
-        ' DisplayFormat.
+        ' The measure's own format wins over any cell format.
         If Not String.IsNullOrEmpty(MyMeasure.FormatString) Then
             Return MyMeasure.FormatString
-        End If
-
-        If Not String.IsNullOrEmpty(MyMeasure.DisplayFormat) Then
-            Return MyMeasure.DisplayFormat
         End If
 
         If Not MyMeasure.IsNumeric Then
@@ -127,7 +122,7 @@ Partial Public Class AdomdPivotTable
         MyIndex = InStr(MyFormatString, CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
 
         If MyIndex > 0 Then
-            MyLeft = Strings.Left(MyFormatString, MyIndex - 1)
+            MyLeft = Microsoft.VisualBasic.Left(MyFormatString, MyIndex - 1)
             ' Mid starts at MyIndex, so the right part still holds the decimal separator for
             ' the next replacement. Group separators are replaced only left of it.
             MyRight = Mid(MyFormatString, MyIndex)

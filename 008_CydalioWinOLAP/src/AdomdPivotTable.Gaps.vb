@@ -575,4 +575,19 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Cell values "
+
+    ''' <summary>
+    ''' The value behind a grid position (the Excel export's cell value): a data cell's number,
+    ''' its formatted text when it holds no number, else what the grid shows.
+    ''' </summary>
+    Public Overrides Function GetCellValue(ByVal MyRow As Integer, ByVal MyCol As Integer) As Object
+        Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = TryCast(Me.GetUserData(MyRow, MyCol), Microsoft.AnalysisServices.AdomdClient.Cell)
+        If MyCell Is Nothing Then Return Me(MyRow, MyCol)
+        If MyCell.Value Is Nothing OrElse IsNumeric(MyCell.Value) OrElse String.IsNullOrEmpty(MyCell.FormattedValue) Then Return MyCell.Value
+        Return MyCell.FormattedValue
+    End Function
+
+#End Region
+
 End Class
