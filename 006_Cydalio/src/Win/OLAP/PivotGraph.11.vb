@@ -139,7 +139,7 @@ Partial Public MustInherit Class PivotGraph
     End Function
 
 
-    Protected Overridable Sub OnPivotGraphMouseDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Protected Overridable Sub OnPivotGraphMouseDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         ' A click on the chart selects the SmartPanel that hosts it. A chart with no parent, or
         ' with a parent of another type, ignores the click.
         Dim mvarIsPanel As Boolean = MyBase.Parent IsNot Nothing AndAlso MyBase.Parent.GetType Is GetType(SmartPanel)
@@ -149,10 +149,10 @@ Partial Public MustInherit Class PivotGraph
         End If
     End Sub
 
-    Protected Overridable Sub OnPivotGrapMouseMove(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Protected Overridable Sub OnPivotGrapMouseMove(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
     End Sub
 
-    Protected Overridable Sub OnPivotGraphMouseUp(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Protected Overridable Sub OnPivotGraphMouseUp(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
     End Sub
 #End Region
 

@@ -28,12 +28,12 @@ Namespace Win.OLAP
 
 #Region " class Event functions "
 
-        Protected Overridable Sub OnMeDragDrop(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs)
+        Protected Overridable Sub OnMeDragDrop(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
             Call Me.DropItemOnPivotTable(EventArgs.Data.GetData(mvarDragItem))
             mvarDragItem = String.Empty
         End Sub
 
-        Protected Overridable Sub OnMeDragOver(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs)
+        Protected Overridable Sub OnMeDragOver(MySender As Object, EventArgs As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
             Dim Types() As String
             Dim I As Integer
 
@@ -109,10 +109,10 @@ Namespace Win.OLAP
             End If
         End Sub
 
-        Protected Overridable Sub OnMeMouseDoubleClick(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        Protected Overridable Sub OnMeMouseDoubleClick(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDoubleClick
         End Sub
 
-        Protected Overridable Sub OnMeMouseDown(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        Protected Overridable Sub OnMeMouseDown(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
             Dim MyPanel As SmartPanel
 
             ' This is an exact type match, so a host whose type derives from SmartPanel is not
@@ -123,10 +123,10 @@ Namespace Win.OLAP
             End If
         End Sub
 
-        Protected Overridable Sub OnMeMouseMove(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        Protected Overridable Sub OnMeMouseMove(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         End Sub
 
-        Protected Overridable Sub OnMeMouseUp(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs)
+        Protected Overridable Sub OnMeMouseUp(MySender As Object, EventArgs As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
             Dim MyAction As MouseButtons
 
             ' Clicks are passed on only in pivot or snapshot mode, and only when there is a query
@@ -153,10 +153,10 @@ Namespace Win.OLAP
 
         End Sub
 
-        Protected Overridable Sub OnMeMouseEnterCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs)
+        Protected Overridable Sub OnMeMouseEnterCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs) Handles Me.MouseEnterCell
         End Sub
 
-        Protected Overridable Sub OnMeMouseLeaveCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs)
+        Protected Overridable Sub OnMeMouseLeaveCell(MySender As Object, EventArgs As C1.Win.C1FlexGrid.RowColEventArgs) Handles Me.MouseLeaveCell
         End Sub
 
 #End Region
