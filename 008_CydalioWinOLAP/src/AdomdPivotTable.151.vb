@@ -19,24 +19,24 @@ Partial Public Class AdomdPivotTable
     HierarchyObjects = New OlapParser.ParserObjects
     Select Case MyPivotAxisIndex
       Case Cydalio.Olap.Data.PivotAxisIndex.ColumnAxis
-        HierarchyObjects = CType(Parser.ColumnAxis.ParserObjects.FindByHierarchy(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = CType(Me.ParserBuilder.ColumnParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
       Case Cydalio.Olap.Data.PivotAxisIndex.RowAxis
-        HierarchyObjects = CType(Parser.RowAxis.ParserObjects.FindByHierarchy(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = CType(Me.ParserBuilder.RowParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
       Case Cydalio.Olap.Data.PivotAxisIndex.FilterAxis
-        HierarchyObjects = CType(Parser.FilterAxis.ParserObjects.FindByHierarchy(MyHierarchy.UniqueName), OlapParser.ParserObjects)
+        HierarchyObjects = CType(Me.ParserBuilder.FilterParser.ParserObjects.Isolate(MyHierarchy.UniqueName), OlapParser.ParserObjects)
     End Select
 
-    DialogDesignHierarchy = New Source.DialogDesignHierarchy(Me, MyHierarchy, PivotData, Images, ColorSchema, Me)
+    DialogDesignHierarchy = New Source.DialogDesignHierarchy(Me, MyHierarchy, PivotData, ImageList16, ColorSchema, Me)
     Try
       With DialogDesignHierarchy
         ' Parent-child hierarchies are shown as a tree, others as a flat list.
         If MyHierarchy.IsParentChildHierarchy Then
-          .LoadTreeMembers(HierarchyObjects)
+          .Initialize(HierarchyObjects)
         Else
-          .LoadListMembers(HierarchyObjects)
+          .Initialize(HierarchyObjects)
         End If
         .ShowDialog()
-        If .IsAccepted Then ParserObjects = CType(.SelectedObjects, OlapParser.ParserObjects)
+        If .DialogOk Then ParserObjects = CType(.ParserObjects, OlapParser.ParserObjects)
       End With
     Finally
       If DialogDesignHierarchy IsNot Nothing Then DialogDesignHierarchy.Dispose()
