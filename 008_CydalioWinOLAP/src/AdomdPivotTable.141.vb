@@ -32,7 +32,7 @@ Partial Public Class AdomdPivotTable
             Return
         End If
 
-        gridRange = MyBase.Grid.Selection
+        gridRange = MyBase.Selection
         t = Not gridRange.IsValid
         If t Then
             Return
@@ -41,12 +41,12 @@ Partial Public Class AdomdPivotTable
         t = gridRange.IsSingleCell
         If t Then
             ' A single cell reports the CellRange itself, not a PivotRange.
-            Me.OnPropertyChanged(Me, PivotTableEvents.SelectionChanged, CObj(gridRange))
+            Me.OnPropertyChanged(Me, PivotTableEvents.SingleCellSelected, CObj(gridRange))
             Return
         End If
 
         ' A block that starts in a fixed header row or column raises no event.
-        t = gridRange.TopRow >= fixedRows AndAlso gridRange.LeftCol >= fixedCols
+        t = gridRange.TopRow >= Me.Rows.Fixed AndAlso gridRange.LeftCol >= Me.Cols.Fixed
         If t Then
             rowCount = gridRange.r2 - gridRange.r1 + 1
             colCount = gridRange.c2 - gridRange.c1 + 1
@@ -72,7 +72,7 @@ Partial Public Class AdomdPivotTable
                 rowPos += 1
                 colPos = 0
                 For gridCol = gridRange.c1 To gridRange.c2
-                    selectedValObject = MyBase.GetPivotValue(gridRow, gridCol)
+                    selectedValObject = Me.GetCellValue(gridRow, gridCol)
                     t = Not (selectedValObject Is Nothing)
                     If t Then
                         ' The column index advances only for non-null cells, so values are
@@ -113,14 +113,14 @@ Partial Public Class AdomdPivotTable
 
                 ValueOnly = vals.Length > 3
                 If ValueOnly Then
-                    pivotRangeSel.Data = stats
+                    pivotRangeSel.Tag = stats
                 Else
-                    ' Listeners must handle both Data types: DescriptiveStatistics for more
+                    ' Listeners must handle both Tag types: DescriptiveStatistics for more
                     ' than three cells, or the raw 1-based Double array otherwise.
-                    pivotRangeSel.Data = vals
+                    pivotRangeSel.Tag = vals
                 End If
 
-                Me.OnPropertyChanged(Me, PivotTableEvents.SelectionChanged, CObj(pivotRangeSel))
+                Me.OnPropertyChanged(Me, PivotTableEvents.MultiCellSelected, CObj(pivotRangeSel))
             End If
         End If
     End Sub
