@@ -62,6 +62,25 @@ Public Class ReportSheetTests
         End Using
     End Sub
 
+    ' The Insert menu of a panel header puts the new query into the sheet's current panel and runs
+    ' that panel there.
+    <Fact>
+    Public Sub AReportInsertedFromThePanelMenuFillsTheCurrentPanelAndRunsIt()
+        Dim MySheetType As New ReportSheetType("Overview", Nothing)
+        MySheetType.ReportGroupTypes.Add(NewGroup("Top", "Links", "Notes"))
+        Using MySheet As New PlainSheet(MySheetType)
+            MySheet.InitialiseControls()
+
+            MySheet.AddReportingServicesReport("http://localhost/ReportServer", "/Sales/Overview")
+
+            Dim MyViewer As Cydalio.Win.OLAP.Source.ReportViewerSource = Assert.IsType(Of Cydalio.Win.OLAP.Source.ReportViewerSource)(MySheet.CurrentPanel.Controls(0))
+            Assert.Equal("http://localhost/ReportServer", MyViewer.ServerUrl)
+            Assert.Equal("/Sales/Overview", MyViewer.Path)
+            Assert.Same(MySheet.CurrentPanel, MySheet.ExecutedPanel)
+            Assert.Empty(CType(MySheet.MainPanel.SmartPanelGroups(0), SmartPanelViewer).SmartPanels(1).Controls)
+        End Using
+    End Sub
+
     Private Shared Function NewGroup(ByVal MyName As String, ParamArray MyPanels As String()) As ReportGroupType
         Dim MyGroup As New ReportGroupType(MyName)
         For Each MyPanel In MyPanels
@@ -71,7 +90,7 @@ Public Class ReportSheetTests
     End Function
 
     ''' <summary>
-    ''' The least a sheet needs to stand: no document, and nothing run or added.
+    ''' The least a sheet needs to stand: no document, and nothing added; it notes the panel it runs.
     ''' </summary>
     Private Class PlainSheet
         Inherits Cydalio.Win.OLAP.Source.CVReportSheet
@@ -96,7 +115,9 @@ Public Class ReportSheetTests
         End Sub
         Public Overrides Sub Execute(ByRef MySmartPanelViewer As SmartPanelViewer)
         End Sub
+        Public ExecutedPanel As SmartPanel
         Public Overrides Sub Execute(ByRef MySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
+            ExecutedPanel = MySmartPanel
         End Sub
         Public Overrides Sub RefreshAll()
         End Sub

@@ -1,0 +1,89 @@
+Imports Cydalio.Common
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+
+''' <summary>
+''' The Insert menu of a panel header in 011's main window (PowerPanels.56) puts a new query into
+''' the sheet's current panel: a pivot table of a parser builder or of pivot data, a segmentation,
+''' a rank trend table, a SQL or DAX table, a report server's report or a web page. Each is made by
+''' the factory that makes it elsewhere, added to the current panel and run there as the sheet
+''' runs a panel (Executing, Execute, Executed). No file held these members; the left-out
+''' DropItemOnCurrentPanel overloads did this work over another object model.
+''' </summary>
+Partial Public MustInherit Class CVReportSheet
+
+    Public Sub AddOlapReport(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder)
+        If MyParserBuilder Is Nothing Then Exit Sub
+        Dim MyDataSource As DataSource = Me.GetDataSource(MyParserBuilder.Cube)
+        If MyDataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyDataSource, MyParserBuilder))
+    End Sub
+
+    Public Sub AddPivotData(ByVal MyPivotData As Cydalio.Olap.Data.PivotData)
+        If MyPivotData Is Nothing Then Exit Sub
+        Dim MyDataSource As DataSource = Me.GetDataSource(MyPivotData.Cube)
+        If MyDataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyDataSource, MyPivotData))
+    End Sub
+
+    ' A segmentation names no cube: it runs on the data source of the sheet's pivot table.
+    Public Sub AddSegmentation(ByVal MySAData As Cydalio.BIAnalysis.Segmentation.SAData)
+        If MySAData Is Nothing Then Exit Sub
+        Dim MyDataSource As DataSource = Me.GetDataSource(Nothing)
+        If MyDataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl.CreateInstance(MyDataSource, MySAData))
+    End Sub
+
+    Public Sub AddGraphData(ByVal MyRSData As Cydalio.BIAnalysis.RankStability.RSData)
+        If MyRSData Is Nothing OrElse MyRSData.DataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(AdomdRankTrendTable.CreateInstance(MyRSData.DataSource, MyRSData, QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand))
+    End Sub
+
+    Public Sub AddSQLData(ByVal MySQLData As SQLData)
+        If MySQLData Is Nothing OrElse MySQLData.DataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(New SQLTable(MySQLData.DataSource, MySQLData.Query, MySQLData.DataSource.DatabaseName))
+    End Sub
+
+    Public Sub AddDAXData(ByVal MyDAXData As DAXData)
+        If MyDAXData Is Nothing OrElse MyDAXData.DataSource Is Nothing Then Exit Sub
+        Me.ShowOnCurrentPanel(AdomdDAXTable.CreateInstance(MyDAXData.DataSource, MyDAXData.Query))
+    End Sub
+
+    Public Sub AddReportingServicesReport(ByVal MyServerURL As String, ByVal MyReportPath As String)
+        Me.ShowOnCurrentPanel(ReportViewerSource.CreateInstance(MyServerURL, MyReportPath))
+    End Sub
+
+    ' The page a web browser in the current panel shows; it takes its address from its Tag.
+    Public WriteOnly Property WebPageURL() As Uri
+        Set(ByVal Value As Uri)
+            If Value Is Nothing Then Exit Property
+            Dim MyBrowser As New WebBrowserSource()
+            MyBrowser.Tag = Value
+            Me.ShowOnCurrentPanel(MyBrowser)
+        End Set
+    End Property
+
+    ' The data source whose cube a query is made on, among the document's data sources; else the
+    ' data source of the sheet's pivot table.
+    Private Function GetDataSource(ByVal MyCube As Cydalio.Connectors.Olap.Cube) As DataSource
+        If MyCube IsNot Nothing AndAlso Me.OwnerDocument IsNot Nothing AndAlso Me.OwnerDocument.CurrentSolution IsNot Nothing Then
+            For Each MyDataSource As DataSource In Me.OwnerDocument.CurrentSolution.DataSourceClient.DataSources
+                If MyDataSource.IsCubeAvailable AndAlso MyDataSource.Cube Is MyCube Then Return MyDataSource
+            Next
+        End If
+        If Me.PivotTable IsNot Nothing Then Return Me.PivotTable.QueryDataSource
+        Return Nothing
+    End Function
+
+    Private Sub ShowOnCurrentPanel(ByVal MyControl As Control)
+        Dim MyPanel As SmartPanel = Me.CurrentPanel
+        If MyControl Is Nothing OrElse MyPanel Is Nothing Then Exit Sub
+        If TypeOf MyControl Is IColorSchema Then CType(MyControl, IColorSchema).ColorSchema = Me.ColorSchema
+        MyControl.Dock = DockStyle.Fill
+        MyPanel.Controls.Add(MyControl)
+        RaiseDocumentEvent(CVDocumentEvents.Executing, Nothing)
+        Me.Execute(MyPanel)
+        RaiseDocumentEvent(CVDocumentEvents.Executed, Nothing)
+    End Sub
+
+End Class
