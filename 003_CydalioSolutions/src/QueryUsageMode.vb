@@ -20,9 +20,22 @@ Public Enum QueryUsageMode
     ''' <summary>The two modes in which AdomdRankTrendTable.CreateInstance gives a rank trend table.</summary>
     IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
     IndividualRankPeriodTrendOfIndividualPerformanceOfAttribute
-    ''' <summary>The pivot's own mode under the names 011's main window reads for the analysing table and a panel it opens.</summary>
-    Analysis = Pivot
-    USED_BY_ANALYSIS = Pivot
     ''' <summary>A table that shows a query's result rows (its DataTable) rather than a cell set.</summary>
     Query = 10
 End Enum
+
+''' <summary>
+''' The name a report file keeps a usage mode under (its Usage element): the enumeration's own name
+''' for the value, as ToString may answer any other name that shares it (PivotTable for Pivot,
+''' SnapshotAnalysis for SnapShot, DAXTable for DAX).
+''' </summary>
+Public Module QueryUsageModeNames
+    Public Function UsageName(ByVal MyMode As QueryUsageMode) As String
+        Select Case MyMode
+            Case QueryUsageMode.Pivot : Return "Pivot"
+            Case QueryUsageMode.SnapShot : Return "SnapShot"
+            Case QueryUsageMode.DAX : Return "DAX"
+        End Select
+        Return MyMode.ToString
+    End Function
+End Module

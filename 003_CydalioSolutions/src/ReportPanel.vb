@@ -179,15 +179,15 @@ Public Class ReportPanel
                 ' matching as Type.
                 Select Case myNodeValue
 
-                    Case QueryUsageMode.Pivot.ToString
+                    Case UsageName(QueryUsageMode.Pivot)
 
                         myQueryUsage = QueryUsageMode.Pivot
 
-                    Case QueryUsageMode.SnapShot.ToString
+                    Case UsageName(QueryUsageMode.SnapShot)
 
                         myQueryUsage = QueryUsageMode.SnapShot
 
-                    Case QueryUsageMode.Both.ToString
+                    Case UsageName(QueryUsageMode.Both)
 
                         myQueryUsage = QueryUsageMode.Both
 

@@ -206,7 +206,7 @@ Partial Public Class SolutionFile
             PrepareDocElement(MyReportPanelElement, Nothing, "ID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
             PrepareDocElement(MyReportPanelElement, Nothing, "PanelID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
             PrepareDocElement(MyReportPanelElement, Nothing, "Type", vbNullString, vbNullString, Cydalio.Solutions.QueryTypeEnum.MDXQuery.ToString)
-            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, Cydalio.Solutions.QueryUsageMode.Pivot.ToString)
+            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, UsageName(Cydalio.Solutions.QueryUsageMode.Pivot))
 
             PrepareDocElement(MyReportPanelElement, Nothing, "Lag", vbNullString, vbNullString, "0")
 

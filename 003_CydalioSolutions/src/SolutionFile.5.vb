@@ -75,7 +75,7 @@ Partial Public Class SolutionFile
                         ' PanelID holds UniquePanelID, which is kept separately from ID.
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "PanelID", Nothing, Nothing, RPT.PanelID)
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "Type", Nothing, Nothing, RPT.Type.ToString)
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, RPT.QueryUsageMode.ToString)
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, UsageName(RPT.QueryUsageMode))
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "Lag", Nothing, Nothing, RPT.Lag)
 
                         ' Panel types not listed here get only the common fields above, with
