@@ -87,10 +87,10 @@ Partial Public Class AdomdPivotTable
                 For LoopCount1 = 0 To MemberCount - 1
                     ' Unlike the sort lookup, only cells holding exactly a Member count here.
                     ' Cells holding a PivotWithMember are never returned for drill-down.
-                    IsMember = Me.Item(MyRow, LoopCount1) IsNot Nothing AndAlso Me.Item(MyRow, LoopCount1).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
+                    IsMember = Me.GetUserData(MyRow, LoopCount1) IsNot Nothing AndAlso Me.GetUserData(MyRow, LoopCount1).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
 
                     If IsMember Then
-                        PivotMember = CType(Me.Item(MyRow, LoopCount1), Microsoft.AnalysisServices.AdomdClient.Member)
+                        PivotMember = CType(Me.GetUserData(MyRow, LoopCount1), Microsoft.AnalysisServices.AdomdClient.Member)
                         Elements.Add(PivotMember)
                     End If
                 Next
@@ -100,10 +100,10 @@ Partial Public Class AdomdPivotTable
 
             If HasMembers Then
                 For LoopCount2 = 0 To MemberCount - 1
-                    IsMember = Me.Item(MyRow, LoopCount2) IsNot Nothing AndAlso Me.Item(MyRow, LoopCount2).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
+                    IsMember = Me.GetUserData(MyRow, LoopCount2) IsNot Nothing AndAlso Me.GetUserData(MyRow, LoopCount2).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member)
 
                     If IsMember Then
-                        PivotMember = CType(Me.Item(MyRow, LoopCount2), Microsoft.AnalysisServices.AdomdClient.Member)
+                        PivotMember = CType(Me.GetUserData(MyRow, LoopCount2), Microsoft.AnalysisServices.AdomdClient.Member)
                         ' The measures level is found by an exact, case-sensitive match on its
                         ' level name. A member whose level name is written in any other form
                         ' is kept.

@@ -23,14 +23,14 @@ Partial Public Class AdomdPivotTable
             Dim MyPivotItems As New List(Of PivotCellInfo)
             MyPivotSelectedCellInfo.ColumnMembers = Me.GetDrillDownElements_Column(MyColIndex, False)
             ' Rows above this index hold the column headers, so only data rows are scanned.
-            Dim FirstIndex As Integer = NumberOfVisibleMembersColumns
+            Dim FirstIndex As Integer = mvarStartRow
             LastIndex = Me.Rows.Count - 1
             For I = FirstIndex To LastIndex
-                If CubeCells(I, MyColIndex) IsNot Nothing Then
+                If GetUserData(I, MyColIndex) IsNot Nothing Then
                     ' This is an exact type match, so objects of any type derived from Cell are
                     ' skipped.
-                    If CubeCells(I, MyColIndex).GetType() Is GetType(Cell) Then
-                        MyCell = CType(CubeCells(I, MyColIndex), Cell)
+                    If GetUserData(I, MyColIndex).GetType() Is GetType(Cell) Then
+                        MyCell = CType(GetUserData(I, MyColIndex), Cell)
                         Dim b As Boolean = ((MyCell IsNot Nothing))
                         If (b) Then
                             MyPivotItem = New PivotCellInfo()
