@@ -415,7 +415,7 @@ Partial Public Class AdomdPivotTable
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
-            Case PivotTableOperations.RemoveFilter
+            Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
@@ -555,8 +555,8 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
-    ''' A filter's hierarchy (given itself, or as a filter member) leaves the filter axis, and the
-    ''' table runs again.
+    ''' A filter's hierarchy (given itself, or as a filter member: the filter explorer's remove, the
+    ''' report's clear) leaves the filter axis, and the table runs again.
     ''' </summary>
     Private Sub RemoveFilter(ByVal MyObject As Object)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy)

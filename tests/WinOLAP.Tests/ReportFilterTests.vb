@@ -8,7 +8,7 @@ Imports Xunit
 ''' The report filters of the main window's documents over the sample cube: a member from the cube
 ''' browser becomes a report filter (GetReportFilters2, AddReportFilters) in the table's slicer,
 ''' the document replaces it (ReplaceParserFilter), and the filter explorer removes it
-''' (DoThisOperation RemoveFilter); the table runs again each time.
+''' (DoThisOperation RemoveFilter, as the report's ClearReportFilter); the table runs again each time.
 ''' </summary>
 Public Class ReportFilterTests
 
@@ -42,6 +42,13 @@ Public Class ReportFilterTests
             MyTable.DoThisOperation(PivotTableOperations.RemoveFilter, MyTable.ParserBuilder.FilterParser.ParserFilterMembers(0))
             SamplePivotTable.WaitForQuery(MyTable)
             Assert.Empty(MyTable.ParserBuilder.FilterParser.ParserObjects)
+            Assert.Equal(MyTotals, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1))})
+
+            ' The report's clear filter does the same.
+            MyTable.AddReportFilters(MyGermany, True)
+            SamplePivotTable.WaitForQuery(MyTable)
+            MyTable.DoThisOperation(PivotTableOperations.ClearReportFilter, MyTable.ParserBuilder.FilterParser.ParserFilterMembers(0))
+            SamplePivotTable.WaitForQuery(MyTable)
             Assert.Equal(MyTotals, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1))})
         End Using
     End Sub
