@@ -107,47 +107,47 @@ Public Class ReportPanel
                 ' a Tag.
                 Select Case myNodeValue
 
-                    Case QueryTypeEnum.MDXQuery.ToString
+                    Case DeclaredName(QueryTypeEnum.MDXQuery)
 
                         mvarFileType = QueryTypeEnum.MDXQuery
 
-                    Case QueryTypeEnum.Empty.ToString
+                    Case DeclaredName(QueryTypeEnum.Empty)
 
                         mvarFileType = QueryTypeEnum.Empty
 
-                    Case QueryTypeEnum.MDXEditor.ToString
+                    Case DeclaredName(QueryTypeEnum.MDXEditor)
 
                         mvarFileType = QueryTypeEnum.MDXEditor
 
-                    Case QueryTypeEnum.MSSQLQuery.ToString
+                    Case DeclaredName(QueryTypeEnum.MSSQLQuery)
 
                         mvarFileType = QueryTypeEnum.MSSQLQuery
 
-                    Case QueryTypeEnum.DAXQuery.ToString
+                    Case DeclaredName(QueryTypeEnum.DAXQuery)
 
                         mvarFileType = QueryTypeEnum.DAXQuery
 
-                    Case QueryTypeEnum.MDXGraph.ToString
+                    Case DeclaredName(QueryTypeEnum.MDXGraph)
 
                         mvarFileType = QueryTypeEnum.MDXGraph
 
-                    Case QueryTypeEnum.SegmentationQuery.ToString
+                    Case DeclaredName(QueryTypeEnum.SegmentationQuery)
 
                         mvarFileType = QueryTypeEnum.SegmentationQuery
 
-                    Case QueryTypeEnum.WebBrowser.ToString
+                    Case DeclaredName(QueryTypeEnum.WebBrowser)
 
                         mvarFileType = QueryTypeEnum.WebBrowser
 
-                    Case QueryTypeEnum.ReportViewer.ToString
+                    Case DeclaredName(QueryTypeEnum.ReportViewer)
 
                         mvarFileType = QueryTypeEnum.ReportViewer
 
-                    Case QueryTypeEnum.KPIViewer.ToString
+                    Case DeclaredName(QueryTypeEnum.KPIViewer)
 
                         mvarFileType = QueryTypeEnum.KPIViewer
 
-                    Case QueryTypeEnum.RankQuadrantQuery.ToString
+                    Case DeclaredName(QueryTypeEnum.RankQuadrantQuery)
 
                         mvarFileType = QueryTypeEnum.RankQuadrantQuery
 
@@ -179,15 +179,15 @@ Public Class ReportPanel
                 ' matching as Type.
                 Select Case myNodeValue
 
-                    Case UsageName(QueryUsageMode.Pivot)
+                    Case DeclaredName(QueryUsageMode.Pivot)
 
                         myQueryUsage = QueryUsageMode.Pivot
 
-                    Case UsageName(QueryUsageMode.SnapShot)
+                    Case DeclaredName(QueryUsageMode.SnapShot)
 
                         myQueryUsage = QueryUsageMode.SnapShot
 
-                    Case UsageName(QueryUsageMode.Both)
+                    Case DeclaredName(QueryUsageMode.Both)
 
                         myQueryUsage = QueryUsageMode.Both
 

@@ -205,8 +205,8 @@ Partial Public Class SolutionFile
             PrepareDocElement(MyReportPanelElement, Nothing, "Name", vbNullString, vbNullString, "Panel 1")
             PrepareDocElement(MyReportPanelElement, Nothing, "ID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
             PrepareDocElement(MyReportPanelElement, Nothing, "PanelID", vbNullString, vbNullString, Strings.GuidHelper.GetGUID(False, True))
-            PrepareDocElement(MyReportPanelElement, Nothing, "Type", vbNullString, vbNullString, Cydalio.Solutions.QueryTypeEnum.MDXQuery.ToString)
-            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, UsageName(Cydalio.Solutions.QueryUsageMode.Pivot))
+            PrepareDocElement(MyReportPanelElement, Nothing, "Type", vbNullString, vbNullString, DeclaredName(Cydalio.Solutions.QueryTypeEnum.MDXQuery))
+            PrepareDocElement(MyReportPanelElement, Nothing, "Usage", vbNullString, vbNullString, DeclaredName(Cydalio.Solutions.QueryUsageMode.Pivot))
 
             PrepareDocElement(MyReportPanelElement, Nothing, "Lag", vbNullString, vbNullString, "0")
 

@@ -118,8 +118,8 @@ Partial Public Class SolutionFile
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Name", Nothing, Nothing, mvarReportPanelType.Text)
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "ID", Nothing, Nothing, mvarReportPanelType.ID.ToString)
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "PanelID", Nothing, Nothing, mvarReportPanelType.PanelID)
-                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Type", Nothing, Nothing, mvarReportPanelType.Type.ToString)
-                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Usage", Nothing, Nothing, UsageName(mvarReportPanelType.QueryUsageMode))
+                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Type", Nothing, Nothing, DeclaredName(mvarReportPanelType.Type))
+                        PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Usage", Nothing, Nothing, DeclaredName(mvarReportPanelType.QueryUsageMode))
                         PrepareDocElement(mvarReportPanelTypeElement, Nothing, "Lag", Nothing, Nothing, mvarReportPanelType.Lag.ToString)
 
                         ' Panel types not listed here get only the common elements above and no

@@ -74,8 +74,8 @@ Partial Public Class SolutionFile
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "ID", Nothing, Nothing, RPT.ID)
                         ' PanelID holds UniquePanelID, which is kept separately from ID.
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "PanelID", Nothing, Nothing, RPT.PanelID)
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Type", Nothing, Nothing, RPT.Type.ToString)
-                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, UsageName(RPT.QueryUsageMode))
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Type", Nothing, Nothing, DeclaredName(RPT.Type))
+                        Me.PrepareDocElement(xmlReportPanel, Nothing, "Usage", Nothing, Nothing, DeclaredName(RPT.QueryUsageMode))
                         Me.PrepareDocElement(xmlReportPanel, Nothing, "Lag", Nothing, Nothing, RPT.Lag)
 
                         ' Panel types not listed here get only the common fields above, with

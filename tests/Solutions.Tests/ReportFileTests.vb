@@ -28,6 +28,7 @@ Public Class ReportFileTests
             Dim MyGroupType As New ReportGroupType("Top")
             MySheetType.Direction = PanelDirection.Horizontal
             MyGroupType.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.WebBrowser, Nothing, "Links"))
+            MyGroupType.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.MDXQuery, Nothing, "Sales", QueryUsageMode.SnapShot))
             MySheetType.ReportGroupTypes.Add(MyGroupType)
             MyTypes.Add(MySheetType)
             MyFile.ReCreateDocument(MyTypes, MyFile.LinkedParameters, "Checked", False)
@@ -39,6 +40,12 @@ Public Class ReportFileTests
             Assert.Equal(PanelDirection.Horizontal, MySheet.Direction)
             Assert.Equal("Top", MySheet.ReportGroups.First().Name)
             Assert.Equal("Links", MySheet.ReportGroups.First().ReportPanels.First().Name)
+            ' A panel's type and usage are kept under the enumerations' own names (not the other
+            ' names their values carry), so files of either origin read back alike.
+            Dim MyText As String = File.ReadAllText(Path.Combine(MyDirectory, "Sales.Cydalio"))
+            Assert.Contains("[MDXQuery]", MyText)
+            Assert.Contains("[SnapShot]", MyText)
+            Assert.Equal(QueryTypeEnum.MDXQuery, MySheet.ReportGroups.First().ReportPanels.Last().FileType)
         Finally
             Directory.Delete(MyDirectory, True)
         End Try

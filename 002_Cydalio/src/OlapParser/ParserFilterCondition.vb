@@ -93,9 +93,9 @@ Namespace OlapParser
             Dim myString As String
 
             myString = ""
-            myString = myString & "ExpressionConnector:" & FilterExpressionConnector.ToString & ";"
+            myString = myString & "ExpressionConnector:" & DeclaredName(FilterExpressionConnector) & ";"
             myString = myString & "ItemName:" & FilterItemName & ";"
-            myString = myString & "Operator:" & FilterOperator.ToString & ";"
+            myString = myString & "Operator:" & DeclaredName(FilterOperator) & ";"
             myString = myString & "Expression:" & FilterExpression & ";"
 
             myReturnValue = myString
@@ -160,15 +160,15 @@ Namespace OlapParser
                                     ' A name not listed here leaves the connector at its previous
                                     ' value.
                                     Select Case myValueName
-                                        Case CVFunctionConnector.ExpressionAnd.ToString
+                                        Case DeclaredName(CVFunctionConnector.ExpressionAnd)
                                             myNextConnector = CVFunctionConnector.ExpressionAnd
-                                        Case CVFunctionConnector.ExpressionAndNot.ToString
+                                        Case DeclaredName(CVFunctionConnector.ExpressionAndNot)
                                             myNextConnector = CVFunctionConnector.ExpressionAndNot
-                                        Case CVFunctionConnector.ExpressionNone.ToString
+                                        Case DeclaredName(CVFunctionConnector.ExpressionNone)
                                             myNextConnector = CVFunctionConnector.ExpressionNone
-                                        Case CVFunctionConnector.ExpressionOr.ToString
+                                        Case DeclaredName(CVFunctionConnector.ExpressionOr)
                                             myNextConnector = CVFunctionConnector.ExpressionOr
-                                        Case CVFunctionConnector.ExpressionOrNot.ToString
+                                        Case DeclaredName(CVFunctionConnector.ExpressionOrNot)
                                             myNextConnector = CVFunctionConnector.ExpressionOrNot
                                     End Select
                                 End If
@@ -188,19 +188,19 @@ Namespace OlapParser
                                     ' An unrecognised name leaves OperatorNone, which makes the
                                     ' condition fail the final check.
                                     Select Case myNextValueName
-                                        Case CVFunctionOperator.OperatorDifferent.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorDifferent)
                                             myNextOperator = CVFunctionOperator.OperatorDifferent
-                                        Case CVFunctionOperator.OperatorEqual.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorEqual)
                                             myNextOperator = CVFunctionOperator.OperatorEqual
-                                        Case CVFunctionOperator.OperatorLess.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorLess)
                                             myNextOperator = CVFunctionOperator.OperatorLess
-                                        Case CVFunctionOperator.OperatorLessOrEqual.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorLessOrEqual)
                                             myNextOperator = CVFunctionOperator.OperatorLessOrEqual
-                                        Case CVFunctionOperator.OperatorMore.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorMore)
                                             myNextOperator = CVFunctionOperator.OperatorMore
-                                        Case CVFunctionOperator.OperatorMoreOrEqual.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorMoreOrEqual)
                                             myNextOperator = CVFunctionOperator.OperatorMoreOrEqual
-                                        Case CVFunctionOperator.OperatorNone.ToString
+                                        Case DeclaredName(CVFunctionOperator.OperatorNone)
                                             myNextOperator = CVFunctionOperator.OperatorNone
                                     End Select
                                 End If
