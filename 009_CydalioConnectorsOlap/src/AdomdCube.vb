@@ -327,6 +327,8 @@ Partial Public Class AdomdCube
         For Each MyMember As Member In CachedMembers
             If MyMember.Level Is MyLevel Then MyMembers.Add(MyMember)
         Next
+        ' Single members looked up by name are cached too: only the whole level counts as held.
+        If MyMembers.Count < MyLevel.MemberCount Then MyMembers.Clear()
         Return MyMembers
     End Function
 
@@ -335,6 +337,8 @@ Partial Public Class AdomdCube
         For Each MyMember As Member In CachedMembers
             If MyMember.ServerMember IsNot Nothing AndAlso MyMember.ServerMember.Parent IsNot Nothing AndAlso MyMember.ServerMember.Parent.UniqueName = MyParentMember.UniqueName Then MyMembers.Add(MyMember)
         Next
+        ' As for a level: only all the children count as held.
+        If MyMembers.Count < MyParentMember.ChildCount Then MyMembers.Clear()
         Return MyMembers
     End Function
 

@@ -28,7 +28,7 @@ Public Class DialogDesignHierarchyTests
             ' The database lists whole levels (the (All) level holds its one member).
             MyCube.Database.LoadAllMembers = True
             Dim MyAxis As New ParserObjects
-            MyAxis.Add(New ParserObject(MyCube.Members(MyCalendar.Levels(1)).Cast(Of Member)().First(Function(m) m.Name = "2023")))
+            MyAxis.Add(New ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Year].&[2023]")))
 
             Using MyDialog As New DialogDesignHierarchy(Nothing, MyCalendar, Nothing, New ImageList(), ColorSchemaEnum.Blue, Nothing)
                 MyDialog.Initialize(MyAxis)
