@@ -21,7 +21,7 @@ Public Class RankTrendExplorer
     Get
       ' Created on first read and placed on its tab. Later reads return the same instance.
       If mvarRankCurrentGrid Is Nothing Then
-        mvarRankCurrentGrid = GetPowerPanelsGrid(PowerPanelsGridType.RankCurrent)
+        mvarRankCurrentGrid = Cydalio.Win.OLAP.AdomdPowerPanelsGrid.CreateInstance(PowerPanelsGridType.RankCurrent)
         mvarRankCurrentGrid.ColorSchema = Me.ColorSchema
         mvarRankCurrentGrid.Dock = DockStyle.Fill
         mvarRankCurrentGrid.BringToFront()
@@ -35,7 +35,7 @@ Public Class RankTrendExplorer
   Public ReadOnly Property RankStatisticsGrid() As Cydalio.Win.OLAP.PowerPanelsGrid
     Get
       If mvarRankStatisticsGrid Is Nothing Then
-        mvarRankStatisticsGrid = GetPowerPanelsGrid(PowerPanelsGridType.RankStatistics)
+        mvarRankStatisticsGrid = Cydalio.Win.OLAP.AdomdPowerPanelsGrid.CreateInstance(PowerPanelsGridType.RankStatistics)
         mvarRankStatisticsGrid.ColorSchema = Me.ColorSchema
         mvarRankStatisticsGrid.Dock = DockStyle.Fill
         mvarRankStatisticsGrid.BringToFront()

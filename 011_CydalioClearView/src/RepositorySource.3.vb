@@ -115,7 +115,7 @@ Partial Public Class RepositorySource
 
         ' The placeholder is removed before loading so it never sits beside the real children.
         e.Node.Nodes.Clear()
-        LoadChildNodes(e.Node)
+        AddReportGroupsAndReports(e.Node)
     End Sub
 
     Private Sub Me_NodeMouseClick(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles Me.NodeMouseClick
@@ -180,7 +180,7 @@ Partial Public Class RepositorySource
             Exit Sub
         End If
 
-        Me.MainForm.ShowReportWizard(DirectCast(DirectCast(e.Node, TreeNode).Tag, Report))
+        DirectCast(Me.TopLevelControl.FindForm, IExecuteDocuments).Execute(DirectCast(DirectCast(e.Node, TreeNode).Tag, Report))
     End Sub
 #End Region
 

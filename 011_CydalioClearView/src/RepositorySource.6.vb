@@ -107,7 +107,7 @@ Partial Public Class RepositorySource
         If Me.SelectedNode.Tag Is Nothing Then Exit Sub
         If Me.SelectedNode.Tag.GetType() IsNot GetType(PowerPanelsRepository) Then Exit Sub
 
-        CType(Me.SelectedNode.Tag, PowerPanelsRepository).Close()
+        CType(Me.SelectedNode.Tag, PowerPanelsRepository).Disconnect()
         Me.SelectedNode.Nodes.Clear()
         ' The placeholder child keeps the expand sign on the closed repository's node after
         ' its children are cleared.
@@ -127,8 +127,8 @@ Partial Public Class RepositorySource
         lRepository = CType(Me.SelectedNode.Tag, PowerPanelsRepository)
 
         Dim wr As RepositoryAdminWindow
-        ' This control's Parent must be a ClearView, or the casts throw.
-        wr = New RepositoryAdminWindow(lRepository, CType(CType(Me.Parent, ClearView).MenuImages, ImageList), CType(CType(Me.Parent, ClearView).ChartPropertyImages, ImageList), CType(Me.Parent, ClearView).DataPropertyImages)
+        ' The window takes the main window's image lists and colour schema.
+        wr = New RepositoryAdminWindow(lRepository, Me.Caller.ImageList16, Me.Caller.ImageList32, Me.Caller.ColorSchema)
         Try
             wr.ShowDialog(Me)
         Finally
@@ -146,7 +146,7 @@ Partial Public Class RepositorySource
         If Me.SelectedNode.Tag.GetType() IsNot GetType(Report) Then Exit Sub
 
         ' The top-level form must be the main window, or DirectCast throws.
-        DirectCast(Me.TopLevelControl.FindForm, PowerPanels).OpenReport(CType(Me.SelectedNode.Tag, Report))
+        DirectCast(Me.TopLevelControl.FindForm, IExecuteDocuments).Execute(CType(Me.SelectedNode.Tag, Report))
 
     End Sub
 
@@ -161,12 +161,12 @@ Partial Public Class RepositorySource
 
             Case Me.SelectedNode.Tag.GetType() Is GetType(PowerPanelsRepository)
                 ' The administration data is refreshed before the node is rebuilt.
-                CType(Me.SelectedNode.Tag, PowerPanelsRepository).RefreshRepositoryAdministration()
-                RefreshNode(Me, Me.SelectedNode)
+                CType(Me.SelectedNode.Tag, PowerPanelsRepository).Refresh()
+                AddReportGroupsAndReports(Me.SelectedNode)
 
             Case Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup)
                 CType(Me.SelectedNode.Tag, ReportGroup).RefreshGroupAdministration()
-                RefreshNode(Me, Me.SelectedNode)
+                AddReportGroupsAndReports(Me.SelectedNode)
 
         End Select
 

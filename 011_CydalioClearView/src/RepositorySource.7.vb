@@ -118,16 +118,16 @@ Partial Public Class RepositorySource
                 For Each myNode In Me.mvarFindNode.Nodes
                     If myNode.Tag IsNot Nothing AndAlso myNode.Tag.GetType() Is GetType(Report) Then
                         myNodeReport = CType(myNode.Tag, Report)
-                        ' Duplicates are matched by ReportId, not by object reference, so a fresh
+                        ' Duplicates are matched by ObjectGUID, not by object reference, so a fresh
                         ' Report instance for an already listed report adds no second node.
-                        If Equals(MyReport.ReportInfo.ReportId, myNodeReport.ReportInfo.ReportId) Then
+                        If Equals(MyReport.ObjectGUID, myNodeReport.ObjectGUID) Then
                             myReportFound = True
                         End If
                     End If
                 Next
             End If
             If Not myReportFound Then
-                myNewNode = New TreeNode(MyReport.GetReportGroupText)
+                myNewNode = New TreeNode(MyReport.ToString)
                 ' Both indexes are set to the same value so the icon does not change when the node
                 ' is selected.
                 myNewNode.SelectedImageIndex = 36

@@ -103,7 +103,7 @@ Partial Public Class RepositorySource
                             'Child nodes not yet initialised for the report group
                             If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
                                 mvarNode.Nodes.Clear()
-                                LoadReportGroups(mvarNode)
+                                AddReportGroupsAndReports(mvarNode)
                             End If
                             mvarNode.Expand()
                         End If
@@ -113,7 +113,7 @@ Partial Public Class RepositorySource
                         If Not mvarNode.IsExpanded Then
                             If mvarNode.Nodes.Count = 1 AndAlso mvarNode.Nodes(0).Text.Equals("_node_Dummy_") Then
                                 mvarNode.Nodes.Clear()
-                                LoadReportGroups(mvarNode)
+                                AddReportGroupsAndReports(mvarNode)
                             End If
                             mvarNode.Expand()
                         End If

@@ -32,7 +32,7 @@ Public Class SnapshotExplorer
       Get
          ' Built only on first read; later reads return the same grid.
          If Me.mvarSimpleGrid Is Nothing Then
-            Me.mvarSimpleGrid = Cydalio.Win.OLAP.Source.SourceHelper.GetPowerPanelsGrid(Cydalio.Solutions.PowerPanelsGridType.ClearView)
+            Me.mvarSimpleGrid = Cydalio.Win.OLAP.AdomdPowerPanelsGrid.CreateInstance(Cydalio.Solutions.PowerPanelsGridType.SnapshotSimpleDisplay)
 
             ' Takes the caller's scheme once, at creation.
             Me.mvarSimpleGrid.ColorSchema = Me.ColorSchema
