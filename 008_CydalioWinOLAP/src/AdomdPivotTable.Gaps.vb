@@ -396,7 +396,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
-    ''' distribution analysis is run over the grid, a calculated member is created, edited or
+    ''' distribution analysis is run over the grid or taken off it, a calculated member is created, edited or
     ''' removed on its axis; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
@@ -411,6 +411,8 @@ Partial Public Class AdomdPivotTable
                 Next
             Case PivotTableOperations.Distribution_Run
                 Me.RunDistributionAnalysis(MyObject)
+            Case PivotTableOperations.Distribution_Remove
+                Me.RemoveDistributionAnalysis(MyObject)
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
@@ -491,6 +493,25 @@ Partial Public Class AdomdPivotTable
             Next
         Next
         Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Completed, MyObject)
+    End Sub
+
+    ''' <summary>
+    ''' Takes a distribution analysis (given itself, or as its measure) off the grid: the cells its
+    ''' ranges coloured lose their range style, and the ranges are emptied.
+    ''' </summary>
+    Private Sub RemoveDistributionAnalysis(ByVal MyObject As Object)
+        Dim MyAnalysis As Cydalio.Olap.Data.DistributionAnalysis = TryCast(MyObject, Cydalio.Olap.Data.DistributionAnalysis)
+        If TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then MyAnalysis = TryCast(CType(MyObject, Cydalio.Olap.Data.PivotMeasure).DistributionAnalysis, Cydalio.Olap.Data.DistributionAnalysis)
+        If MyAnalysis Is Nothing Then Exit Sub
+        Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Removing, MyObject)
+        For Each MyRange As Cydalio.Olap.Data.IDistributionRange In MyAnalysis.Ranges
+            For Each MyCell As Cydalio.Olap.Data.IDistributionCell In MyRange.Cells
+                If MyCell.Row < Me.Rows.Count AndAlso MyCell.Column < Me.Cols.Count Then Me.SetCellStyle(MyCell.Row, MyCell.Column, CType(Nothing, C1.Win.C1FlexGrid.CellStyle))
+            Next
+            MyRange.Cells.Clear()
+            MyRange.IsFound = False
+        Next
+        Me.OnPropertyChanged(Me, PivotTableEvents.Distribution_Removed, MyObject)
     End Sub
 
 #End Region

@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' A distribution analysis run on the pivot table (its Distribution_Run operation) sorts the
-''' measure's cells into the ranges that hold their values and colours each cell as its range.
+''' measure's cells into the ranges that hold their values and colours each cell as its range;
+''' removing it (Distribution_Remove) takes the colours off again.
 ''' </summary>
 Public Class DistributionAnalysisTests
 
@@ -30,6 +31,15 @@ Public Class DistributionAnalysisTests
             For Each MyCell As IDistributionCell In MyLow.Cells.Concat(MyHigh.Cells)
                 Assert.Equal(MyCell.Range.BackColor, MyTable.GetCellStyle(MyCell.Row, MyCell.Column).BackColor)
                 Assert.Equal(CDbl(MyTable(MyCell.Row, 1)), MyCell.Value)
+            Next
+
+            ' Removing the analysis (Distribution_Remove) gives the cells back their own style.
+            Dim MyColoured = MyLow.Cells.Concat(MyHigh.Cells).Select(Function(C) C.Row).ToArray()
+            MyTable.DoThisOperation(PivotTableOperations.Distribution_Remove, MyAnalysis)
+            Assert.Empty(MyLow.Cells)
+            For Each MyRow As Integer In MyColoured
+                Assert.NotEqual(Color.Red, If(MyTable.GetCellStyle(MyRow, 1) Is Nothing, Color.Empty, MyTable.GetCellStyle(MyRow, 1).BackColor))
+                Assert.NotEqual(Color.SteelBlue, If(MyTable.GetCellStyle(MyRow, 1) Is Nothing, Color.Empty, MyTable.GetCellStyle(MyRow, 1).BackColor))
             Next
         End Using
     End Sub
