@@ -66,7 +66,7 @@ Partial Public Class PowerPanels
                     ' FormatNumber here uses four decimals, a leading zero, a minus sign rather
                     ' than parentheses, and digit grouping, e.g. 1234.5 becomes 1,234.5000 with
                     ' the current culture's separators.
-                    RLAverage.Text = UniversalMessages.msgAverage & ": " & FormatNumber(CType(MyPivotRange.Data, DescriptiveStatistics).Mean, 4, TriState.True, TriState.False, TriState.True)
+                    RLAverage.Text = UniversalMessages.msgAverage & ": " & FormatNumber(CType(MyPivotRange.Data, DescriptiveStatistics).MeanAverage, 4, TriState.True, TriState.False, TriState.True)
                     RLCount.Text = UniversalMessages.msgCount & ": " & CType(MyPivotRange.Data, DescriptiveStatistics).Count.ToString
                     RLSum.Text = UniversalMessages.msgSum & ": " & FormatNumber(CType(MyPivotRange.Data, DescriptiveStatistics).Sum, 4, TriState.True, TriState.False, TriState.True)
                 ElseIf MyPivotRange.Data.GetType() Is GetType(Double(,)) Then

@@ -140,7 +140,7 @@ Partial Public Class PowerPanels
                 ' The first true Case wins, so a missing pivot table falls through to Case Else.
                 Select Case True
                     Case Not Me.PivotTable Is Nothing
-                        If Me.PivotTable.QueryUsageMode = Solutions.QueryUsageMode.Analysis Then
+                        If Me.PivotTable.QueryUsageMode = Solutions.QueryUsageMode.Pivot Then
                             If Me.CubeObjectsExplorer.ItemsRequireInitialisation Then
                                 Me.CubeObjectsExplorer.IntializeDataExplorer(Me.PivotTable, False)
                             End If

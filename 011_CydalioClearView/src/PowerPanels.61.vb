@@ -23,39 +23,39 @@ Partial Public Class PowerPanels
             ' TryCast gives Nothing for any other control type; the next line then throws, and the
             ' outer Catch ends the method without printing.
             Dim mReport As DockMultiReport = TryCast(ActiveControl, DockMultiReport)
-            If mReport.MultiReportCtrl.MultiReportDoc.SheetList.Count = 0 Then Exit Sub
+            If mReport.CVReportSheets.Count = 0 Then Exit Sub
 
             ' This counting pass only picks the branch below. Its filter must stay identical to
             ' the two walks that follow, or the count and what actually gets printed will
             ' disagree.
             Dim widgetCount As Integer = 0
             Dim sheetSrc As SheetSource
-            For Each sheetSrc In mReport.MultiReportCtrl.MultiReportDoc.SheetList
-                If Not sheetSrc.PanelList Is Nothing AndAlso sheetSrc.PanelList.Count > 0 Then
+            For Each sheetSrc In mReport.CVReportSheets
+                If Not sheetSrc.MainPanel.SmartPanelGroups Is Nothing AndAlso sheetSrc.MainPanel.SmartPanelGroups.Count > 0 Then
                     Dim pnlViewer As SmartPanelViewer
-                    For Each pnlViewer In sheetSrc.PanelList
-                        If Not pnlViewer.PanelsCollection Is Nothing AndAlso pnlViewer.PanelsCollection.Count > 0 Then
+                    For Each pnlViewer In sheetSrc.MainPanel.SmartPanelGroups
+                        If Not pnlViewer.SmartPanels Is Nothing AndAlso pnlViewer.SmartPanels.Count > 0 Then
                             Dim smartPanelObj As SmartPanel
-                            For Each smartPanelObj In pnlViewer.PanelsCollection
+                            For Each smartPanelObj In pnlViewer.SmartPanels
                                 ' Only the first child of each SmartPanel is checked; any further
                                 ' children are never printed.
-                                If smartPanelObj.PanelsCollection.Count > 0 Then
+                                If smartPanelObj.Controls.Count > 0 Then
                                     Dim iq As Type
                                     ' GetInterface looks the interface up by its full name and
                                     ' returns Nothing when the type does not implement IQuery,
                                     ' which skips the widget.
-                                    iq = smartPanelObj.PanelsCollection(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
+                                    iq = smartPanelObj.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
                                     If Not iq Is Nothing AndAlso iq.IsInterface Then
                                         ' BaseType Is matches the direct base class only. A
                                         ' control that is a PivotTable itself, or that derives
                                         ' from it through an extra level, is not counted.
-                                        If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotTable) Then
+                                        If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotTable) Then
                                             widgetCount = widgetCount + 1
                                         Else
-                                            If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotGraph) Then
+                                            If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotGraph) Then
                                                 widgetCount = widgetCount + 1
                                             Else
-                                                If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl) Then
+                                                If smartPanelObj.Controls(0).GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl) Then
                                                     widgetCount = widgetCount + 1
                                                 End If
                                             End If
@@ -76,19 +76,19 @@ Partial Public Class PowerPanels
 
                     ' The whole tree is walked again with the same filter. With a count of one,
                     ' only a single widget passes it.
-                    For Each sheetSrc In mReport.MultiReportCtrl.MultiReportDoc.SheetList
-                        If Not sheetSrc.PanelList Is Nothing AndAlso sheetSrc.PanelList.Count > 0 Then
+                    For Each sheetSrc In mReport.CVReportSheets
+                        If Not sheetSrc.MainPanel.SmartPanelGroups Is Nothing AndAlso sheetSrc.MainPanel.SmartPanelGroups.Count > 0 Then
                             Dim pnlViewer As SmartPanelViewer
-                            For Each pnlViewer In sheetSrc.PanelList
-                                If Not pnlViewer.PanelsCollection Is Nothing AndAlso pnlViewer.PanelsCollection.Count > 0 Then
+                            For Each pnlViewer In sheetSrc.MainPanel.SmartPanelGroups
+                                If Not pnlViewer.SmartPanels Is Nothing AndAlso pnlViewer.SmartPanels.Count > 0 Then
                                     Dim smartPanelObj As SmartPanel
-                                    For Each smartPanelObj In pnlViewer.PanelsCollection
-                                        If smartPanelObj.PanelsCollection.Count > 0 Then
+                                    For Each smartPanelObj In pnlViewer.SmartPanels
+                                        If smartPanelObj.Controls.Count > 0 Then
                                             Dim iq As Type
-                                            iq = smartPanelObj.PanelsCollection(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
+                                            iq = smartPanelObj.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
                                             If Not iq Is Nothing AndAlso iq.IsInterface Then
-                                                If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotTable) Then
-                                                    Dim pvtTable As PivotTable = CType(smartPanelObj.PanelsCollection(0), PivotTable)
+                                                If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotTable) Then
+                                                    Dim pvtTable As PivotTable = CType(smartPanelObj.Controls(0), PivotTable)
                                                     Dim printDocument As C1.C1Preview.C1PrintDocument
                                                     ' Each widget gets its own Try, so a failure ends
                                                     ' only that widget's preview.
@@ -98,21 +98,21 @@ Partial Public Class PowerPanels
                                                         printInfo = New C1FlexGridPrintInfo
                                                         ' LongPrintOperation is passed as the callback the
                                                         ' wrapper invokes while it builds the document.
-                                                        printDocument = printWrapper.GetPrintDocument(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
+                                                        printDocument = printWrapper.MakeDoc(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
                                                         printDocument.Preview()
                                                     Catch ex As Exception
                                                     End Try
 
                                                 Else
-                                                    If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotGraph) Then
+                                                    If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotGraph) Then
                                                         Try
                                                             Dim printDocument As CVPrintDocument = New CVPrintDocument(Me.CVPageSettings)
-                                                            Dim pvtGraph As PivotGraph = DirectCast(smartPanelObj.PanelsCollection(0), PivotGraph)
+                                                            Dim pvtGraph As PivotGraph = DirectCast(smartPanelObj.Controls(0), PivotGraph)
                                                             ' The graph is assigned between StartDoc and EndDoc,
                                                             ' the same bracket the segmentation image below is
                                                             ' added inside, before Preview is called.
                                                             printDocument.StartDoc()
-                                                            printDocument.PivotGraph = pvtGraph
+                                                            printDocument.InsertC1Chart2D(pvtGraph)
                                                             printDocument.EndDoc()
                                                             printDocument.Preview()
 
@@ -120,7 +120,7 @@ Partial Public Class PowerPanels
                                                         End Try
 
                                                     Else
-                                                        If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl) Then
+                                                        If smartPanelObj.Controls(0).GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl) Then
 
                                                             Try
 
@@ -128,7 +128,7 @@ Partial Public Class PowerPanels
                                                                 Dim bm As Bitmap
                                                                 Dim segButtonControl As Cydalio.BIAnalysis.Segmentation.SegmentationControl
                                                                 Dim imgAlign As C1.C1Preview.ImageAlign
-                                                                segButtonControl = DirectCast(smartPanelObj.PanelsCollection(0), Cydalio.BIAnalysis.Segmentation.SegmentationControl)
+                                                                segButtonControl = DirectCast(smartPanelObj.Controls(0), Cydalio.BIAnalysis.Segmentation.SegmentationControl)
                                                                 ' Segmentation views are printed as a landscape
                                                                 ' snapshot of the control as it is drawn on screen.
                                                                 printDocument.PageLayouts.Default.PageSettings.Landscape = True
@@ -147,7 +147,7 @@ Partial Public Class PowerPanels
                                                                 ' A width and height of 100% with BestFit and
                                                                 ' KeepAspectRatio scale the snapshot to the page
                                                                 ' without distortion, centred horizontally.
-                                                                printDocument.AddImage(bm, "100%", "100%", imgAlign)
+                                                                printDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
                                                                 printDocument.EndDoc()
                                                                 printDocument.Preview()
                                                             Catch ex As Exception
@@ -167,19 +167,19 @@ Partial Public Class PowerPanels
                     ' The items added here are shown together in a single preview.
                     Dim c1MultiDoc As New C1.C1Preview.C1MultiDocument()
 
-                    For Each sheetSrc In mReport.MultiReportCtrl.MultiReportDoc.SheetList
-                        If Not sheetSrc.PanelList Is Nothing AndAlso sheetSrc.PanelList.Count > 0 Then
+                    For Each sheetSrc In mReport.CVReportSheets
+                        If Not sheetSrc.MainPanel.SmartPanelGroups Is Nothing AndAlso sheetSrc.MainPanel.SmartPanelGroups.Count > 0 Then
                             Dim pnlViewer As SmartPanelViewer
-                            For Each pnlViewer In sheetSrc.PanelList
-                                If Not pnlViewer.PanelsCollection Is Nothing AndAlso pnlViewer.PanelsCollection.Count > 0 Then
+                            For Each pnlViewer In sheetSrc.MainPanel.SmartPanelGroups
+                                If Not pnlViewer.SmartPanels Is Nothing AndAlso pnlViewer.SmartPanels.Count > 0 Then
                                     Dim smartPanelObj As SmartPanel
-                                    For Each smartPanelObj In pnlViewer.PanelsCollection
-                                        If smartPanelObj.PanelsCollection.Count > 0 Then
+                                    For Each smartPanelObj In pnlViewer.SmartPanels
+                                        If smartPanelObj.Controls.Count > 0 Then
                                             Dim iq As Type
-                                            iq = smartPanelObj.PanelsCollection(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
+                                            iq = smartPanelObj.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).ToString)
                                             If Not iq Is Nothing AndAlso iq.IsInterface Then
-                                                If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotTable) Then
-                                                    Dim pvtTable As PivotTable = CType(smartPanelObj.PanelsCollection(0), PivotTable)
+                                                If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotTable) Then
+                                                    Dim pvtTable As PivotTable = CType(smartPanelObj.Controls(0), PivotTable)
                                                     Dim printDocument As C1.C1Preview.C1PrintDocument
                                                     ' This branch has no Try per widget, unlike the
                                                     ' single-widget one. One failing widget reaches the
@@ -187,7 +187,7 @@ Partial Public Class PowerPanels
                                                     ' never shown.
                                                     Dim printWrapper As PrintingWrapper = New PrintingWrapper(pvtTable)
                                                     Dim printInfo As C1FlexGridPrintInfo = New C1FlexGridPrintInfo
-                                                    printDocument = printWrapper.GetPrintDocument(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
+                                                    printDocument = printWrapper.MakeDoc(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
                                                     ' Every item of the combined document is switched to
                                                     ' landscape after the wrapper has built it from
                                                     ' CVPageSettings.
@@ -197,15 +197,15 @@ Partial Public Class PowerPanels
                                                         c1MultiDoc.Items.Add(printDocument)
                                                     End If
                                                 Else
-                                                    If smartPanelObj.PanelsCollection(0).GetType.BaseType Is GetType(PivotGraph) Then
+                                                    If smartPanelObj.Controls(0).GetType.BaseType Is GetType(PivotGraph) Then
                                                         Dim chrtDocument As CVPrintDocument = New CVPrintDocument(Me.CVPageSettings)
-                                                        Dim pivotChart As PivotGraph = DirectCast(smartPanelObj.PanelsCollection(0), PivotGraph)
+                                                        Dim pivotChart As PivotGraph = DirectCast(smartPanelObj.Controls(0), PivotGraph)
                                                         ' Charts get the same landscape layout and unit as
                                                         ' the tables, so the combined pages match.
                                                         chrtDocument.PageLayouts.Default.PageSettings.Landscape = True
                                                         chrtDocument.DefaultUnit = CType(5, C1.C1Preview.UnitTypeEnum)
                                                         chrtDocument.StartDoc()
-                                                        chrtDocument.PivotGraph = pivotChart
+                                                        chrtDocument.InsertC1Chart2D(pivotChart)
                                                         chrtDocument.EndDoc()
                                                         If Not chrtDocument Is Nothing Then
                                                             c1MultiDoc.Items.Add(chrtDocument)

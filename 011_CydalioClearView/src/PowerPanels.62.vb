@@ -29,7 +29,7 @@ Partial Public Class PowerPanels
             Dim myControl As Control
             Try
                 Dim rpt As DockMultiReport = TryCast(Me.CurrentDocument, DockMultiReport)
-                If rpt.CopyVisibleListCount = 0 Then Return
+                If rpt.CVReportSheets.Count = 0 Then Return
                 xr2 = CType(rpt.CurrentSheet, CVReportSheet)
                 If xr2 Is Nothing Then Return
                 If xr2.Controls.Count <= 0 Then Return
