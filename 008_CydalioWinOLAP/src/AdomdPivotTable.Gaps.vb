@@ -419,6 +419,8 @@ Partial Public Class AdomdPivotTable
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
+            Case PivotTableOperations.RowAxisFunction_Edit, PivotTableOperations.RowAxisFunction_Remove, PivotTableOperations.ColumnAxisFunction_Edit, PivotTableOperations.ColumnAxisFunction_Remove
+                Me.DoAxisFunctionOperation(MyOperation, MyObject)
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select
@@ -608,6 +610,34 @@ Partial Public Class AdomdPivotTable
         If MyCell.Value Is Nothing OrElse IsNumeric(MyCell.Value) OrElse String.IsNullOrEmpty(MyCell.FormattedValue) Then Return MyCell.Value
         Return MyCell.FormattedValue
     End Function
+
+#End Region
+
+#Region " Axis functions "
+
+    ''' <summary>
+    ''' An axis function (top count, filter...) of the rows or the columns: edit asks the functions
+    ''' dialog for it again and puts the answer in its place, remove takes it off; the axis is
+    ''' prepared again and the table runs.
+    ''' </summary>
+    Private Sub DoAxisFunctionOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
+        Dim MyParserFunction As Cydalio.OlapParser.ParserFunction = TryCast(MyObject, Cydalio.OlapParser.ParserFunction)
+        If MyParserFunction Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyIsRow As Boolean = MyOperation = PivotTableOperations.RowAxisFunction_Edit OrElse MyOperation = PivotTableOperations.RowAxisFunction_Remove
+        Dim MyParser As Cydalio.OlapParser.Parser = If(MyIsRow, mvarParserBuilder.RowParser, mvarParserBuilder.ColumnParser)
+        Dim MyIndex As Integer = MyParser.ParserFunctions.IndexOf(MyParserFunction)
+        If MyIndex < 0 Then Exit Sub
+        If MyOperation = PivotTableOperations.RowAxisFunction_Remove OrElse MyOperation = PivotTableOperations.ColumnAxisFunction_Remove Then
+            MyParser.ParserFunctions.RemoveAt(MyIndex)
+        Else
+            Dim MyNewFunction As Cydalio.OlapParser.ParserFunction = Me.GetParserFunction(MyParserFunction.FunctionName)
+            If MyNewFunction Is Nothing Then Exit Sub
+            MyParser.ParserFunctions(MyIndex) = MyNewFunction
+        End If
+        MyParser.PrepareMdx(If(MyIsRow, Cydalio.Olap.Data.PivotAxisIndex.Rows, Cydalio.Olap.Data.PivotAxisIndex.Columns), False)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
 
 #End Region
 
