@@ -103,34 +103,6 @@ Partial Public Class PowerWindow
         End Try
     End Sub
 
-    Private Sub OnRibbonTabSelected(ByVal MySender As Object, ByVal e As System.EventArgs)
-        If MySender Is Nothing Then Exit Sub
-        ' Select Case True runs the first branch whose test is true. Selecting the rank-trend
-        ' tab does nothing here.
-        Select Case True
-            Case MySender Is TabRankTrend
-            Case MySender Is tabSegmentation
-                ' The menus are built only on the first selection, while the group is still
-                ' empty and no integration type is set. Later selections skip this step.
-                If String.IsNullOrEmpty(IntegrationType) AndAlso grpSegmentation.Items.Count = 0 Then
-                    Me.Cursor = Cursors.WaitCursor
-                    Call SetPanelProgress("Initialising Segementation menus...", True)
-                    Call SegmentationToolBar()
-                    ' The message and progress bar are cleared, and the cursor is reset, only
-                    ' after the menus have been built.
-                    Call SetPanelProgress(String.Empty, False)
-                    Me.Cursor = Cursors.Default
-                End If
-            Case MySender Is tabDistribution
-                If String.IsNullOrEmpty(IntegrationType) AndAlso grpDistribution.Items.Count = 0 Then
-                    Me.Cursor = Cursors.WaitCursor
-                    Call SetPanelProgress("Initialising Distribution menus...", True)
-                    Call DistributionToolBar(False)
-                    Call SetPanelProgress(String.Empty, False)
-                    Me.Cursor = Cursors.Default
-                End If
-        End Select
-    End Sub
 
     Private Sub OnHistoryClick(ByVal MySender As Object, ByVal e As System.EventArgs)
         If MySender Is Nothing Then Exit Sub
@@ -180,35 +152,6 @@ Partial Public Class PowerWindow
 
 #Region " Private Subroutines "
 
-    ''' <summary>
-    ''' All four buttons are disabled first, so they stay disabled when no history source
-    ''' exists.
-    ''' </summary>
-    Private Sub SetHistoryIcons(ByVal MyCurrentDocument As IBaseDocument)
-
-        Call EnableRibbonCommand(cmdHistoryPrevious, False)
-        Call EnableRibbonCommand(cmdHistoryNext, False)
-        Call EnableRibbonCommand(cmdHistoryFirst, False)
-        Call EnableRibbonCommand(cmdHistoryLast, False)
-
-        Dim objQueryHistory As IQueryHistory = Nothing
-        Select Case True
-            Case Me.TaskBarWindow IsNot Nothing
-                objQueryHistory = Me.TaskBarWindow
-            Case Me.CurrentRankTrendAnalysis IsNot Nothing
-                objQueryHistory = Me.CurrentRankTrendAnalysis
-            Case Me.CurrentDataQuery IsNot Nothing
-                objQueryHistory = Me.CurrentDataQuery
-        End Select
-
-        If objQueryHistory IsNot Nothing Then
-            Call EnableRibbonCommand(cmdHistoryPrevious, objQueryHistory.CanMovePrevious)
-            Call EnableRibbonCommand(cmdHistoryNext, objQueryHistory.CanMoveNext)
-            Call EnableRibbonCommand(cmdHistoryFirst, objQueryHistory.CanMoveFirst)
-            Call EnableRibbonCommand(cmdHistoryLast, objQueryHistory.CanMoveLast)
-        End If
-
-    End Sub
 
 #End Region
 

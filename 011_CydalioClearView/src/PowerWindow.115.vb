@@ -59,18 +59,6 @@ Partial Public Class PowerWindow
         End Get
     End Property
 
-    ''' <summary>
-    ''' The same create-once pattern is used for each explorer below.
-    ''' </summary>
-    Public ReadOnly Property Graph2DStylesExplorer() As GraphStylesExplorer
-        Get
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New GraphStylesExplorer(CType(Me, IPowerPanel)))
-                LeftPanel.SelectedPanel.Text = "Graph Styles"
-            End If
-            Return LeftPanel.SelectedPanel
-        End Get
-    End Property
 
     Public ReadOnly Property Graph3DStylesExplorer() As Graph3DStylesExplorer
         Get

@@ -78,57 +78,5 @@ Partial Public Class PowerWindow
 
 #End Region
 
-    ''' <summary>
-    ''' Handler shared by plain and split ribbon buttons; any missing or unexpected sender, tag or
-    ''' view ends it silently.
-    ''' </summary>
-    Private Sub OnFind(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim objFind As CVRibbonButton
-        Dim objRibbonButton As RibbonSplitButton
-
-        ' GetType below would throw on Nothing.
-        If MySender Is Nothing Then
-            Exit Sub
-        End If
-
-        ' Exact type comparison: a sender of a derived button type matches neither case and is
-        ' ignored.
-        Select Case True
-            Case MySender.GetType() Is GetType(CVRibbonButton)
-                objFind = CType(MySender, CVRibbonButton)
-
-                If objFind.Tag Is Nothing Then
-                    Exit Sub
-                End If
-
-                ' Exact match too, so a Tag of a type derived from Hierarchy is rejected.
-                If Not objFind.Tag.GetType() Is GetType(Hierarchy) Then
-                    Exit Sub
-                End If
-
-                If CurrentObject Is Nothing Then
-                    Exit Sub
-                End If
-
-                CurrentObject.Find(CType(objFind.Tag, Hierarchy))
-
-            Case MySender.GetType() Is GetType(RibbonSplitButton)
-                objRibbonButton = CType(MySender, RibbonSplitButton)
-
-                If objRibbonButton.Tag Is Nothing Then
-                    Exit Sub
-                End If
-
-                If Not objRibbonButton.Tag.GetType() Is GetType(Hierarchy) Then
-                    Exit Sub
-                End If
-
-                If CurrentObject Is Nothing Then
-                    Exit Sub
-                End If
-
-                CurrentObject.Find(CType(objRibbonButton.Tag, Hierarchy))
-        End Select
-    End Sub
 
 End Class

@@ -34,7 +34,7 @@ Partial Public Class SheetSource
 
         lDataSource = MyDataObject
 
-        If Not IsNothing(lDataSource.Connection) Then
+        If Not IsNothing(lDataSource.Cube) Then
             ConnectionType = lDataSource.Connection.Provider
 
             Select Case ConnectionType

@@ -98,7 +98,7 @@ Partial Public Class SolutionSource
                 mnuRemoveSolution.Tag = MyDataObject
                 ' The default solution keeps its Remove entry, but shown disabled, so it cannot be
                 ' removed from here.
-                mnuRemoveSolution.Enabled = Not oSolution.IsDefault
+                mnuRemoveSolution.Enabled = Not oSolution.IsPersonal
                 AddHandler mnuChangeDataSource.Click, AddressOf OnMenuChangeDataSource
                 mnuChangeDataSource.Tag = MyDataObject
 
@@ -165,7 +165,7 @@ Partial Public Class SolutionSource
 
                 ' Only MSOLAP and MSSQL add items. ORACLE, OLEDB, ODBC and any other provider type
                 ' still get the New entry, but its submenu stays empty.
-                Select Case oDataSource.ProviderType
+                Select Case oDataSource.Type
                     Case "MSOLAP"
                         mnuDataSourceNewItem = New ToolStripMenuItem(strNewOlapQuery & "...")
                         AddHandler mnuDataSourceNewItem.Click, AddressOf OnMenuNewOlapQuery
@@ -239,7 +239,7 @@ Partial Public Class SolutionSource
 
                 ' Disconnect appears only for a connected source, between Rename and Edit. With
                 ' it, the order is New, Delete, Copy, Rename, Disconnect, Edit, Tools.
-                If oDataSource IsNot Nothing AndAlso oDataSource.IsConnected Then
+                If oDataSource IsNot Nothing AndAlso oDataSource.IsCubeAvailable Then
                     mnuDisconnectDataSource = New ToolStripMenuItem(strDisconnectDataSource)
                     AddHandler mnuDisconnectDataSource.Click, AddressOf OnMenuDisconnectDataSource
                     mnuDisconnectDataSource.Tag = MyDataObject

@@ -46,7 +46,7 @@ Partial Public Class SolutionSource
                     MyFolders = New SolutionFolders
                     ' A Solution's folders are copied into a new collection, while a
                     ' SolutionFolder's own collection is used directly.
-                    MyFolders.AddRange(CType(MyParentNode.Tag, Solution).SolutionFolders)
+                    MyFolders.AddRange(CType(MyParentNode.Tag, Solution).Reports.SolutionFolders)
                 Case MyParentNode.Tag.GetType Is GetType(SolutionFolder)
                     MyFolders = CType(MyParentNode.Tag, SolutionFolder).SolutionFolders
             End Select

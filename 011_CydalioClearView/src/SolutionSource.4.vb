@@ -149,7 +149,7 @@ Partial Public Class SolutionSource
 #Region "Private procedures"
 
     Private Sub AddReports(MySolution As Solution, MySolutionNode As TreeNode)
-        Dim RootFolder As SolutionFolder = MySolution.RootFolder
+        Dim RootFolder As SolutionFolder = MySolution.Reports
         Dim MyNode As TreeNode = Nothing
 
         If RootFolder IsNot Nothing Then

@@ -28,7 +28,7 @@ Partial Public Class SolutionSource
 
             Case e.Node.Tag.GetType() Is GetType(SolutionFolder)
                 ' Cannot rename default solution folder.
-                e.CancelEdit = (DirectCast(e.Node.Tag, SolutionFolder).SolutionFolderType = SolutionFolderType.[Default])
+                e.CancelEdit = (DirectCast(e.Node.Tag, SolutionFolder).Type = SolutionFolderType.Root)
 
             Case e.Node.Tag.GetType() Is GetType(SolutionFile)
 
@@ -249,7 +249,7 @@ Partial Public Class SolutionSource
         SourceSolution = New Solution(SolutionClient, sSolutionPath, False)
         SolutionFolderError = Nothing
 
-        If SourceSolution.VerifySolution Then
+        If SourceSolution.IsValid Then
 
             If Not SolutionClient.RegisterSolution(SourceSolution, SolutionFolderError) Then
                 ' RegisterSolution can fail without giving an error, so a generic one with code

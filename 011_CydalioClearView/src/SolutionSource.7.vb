@@ -248,15 +248,15 @@ Partial Public Class SolutionSource
         dataSource = CType(sender.Tag, DataSource)
 
         ' A data source that is already disconnected is left alone.
-        result = Not dataSource.IsConnected
+        result = Not dataSource.IsCubeAvailable
         If (result = True) Then
             Exit Sub
         End If
 
-        server = CType(dataSource.Connection.GetOlapServer(), Cydalio.Connectors.Olap.Server)
+        server = CType(dataSource.Cube.Server, Cydalio.Connectors.Olap.Server)
         server.Disconnect(True)
 
-        dataSource.Refresh()
+        dataSource.Disconnect()
 
     End Sub
 
