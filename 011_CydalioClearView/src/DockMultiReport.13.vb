@@ -28,7 +28,7 @@ Partial Public Class DockMultiReport
 
         If NoError = True Then
 
-            For Each ReportSheet In ReportSheets
+            For Each ReportSheet In CVReportSheets
 
                 ReportSheet.ExecuteMacro(CVDocumentEvents.LoadingRequested)
 
@@ -47,7 +47,7 @@ Partial Public Class DockMultiReport
 
             ' LoadingDone macros run in a second pass, after every sheet has refreshed, not right
             ' after each sheet.
-            For Each aReportSheet In ReportSheets
+            For Each aReportSheet In CVReportSheets
 
                 aReportSheet.ExecuteMacro(CVDocumentEvents.LoadingDone)
             Next
@@ -77,14 +77,14 @@ Partial Public Class DockMultiReport
 
         Found = False
 
-        For Each Sheet In ReportSheets
+        For Each Sheet In CVReportSheets
 
             If Sheet.ThreadFor.Viewers IsNot Nothing AndAlso Sheet.ThreadFor.Viewers.Count > 0 Then
 
                 For Each Panel In Sheet.ThreadFor.Viewers
-                    If Panel.Panels IsNot Nothing AndAlso Panel.Panels.Count > 0 Then
+                    If Panel.SmartPanels IsNot Nothing AndAlso Panel.SmartPanels.Count > 0 Then
 
-                        For Each aSmartPanel In Panel.Panels
+                        For Each aSmartPanel In Panel.SmartPanels
                             ' The type check is exact, so a subclass of ReportViewerSource is
                             ' skipped. Only the first control of a panel is looked at.
                             If aSmartPanel.Controls.Count > 0 AndAlso aSmartPanel.Controls.Item(0).GetType Is GetType(ReportViewerSource) Then
@@ -120,14 +120,14 @@ Partial Public Class DockMultiReport
         Dim QueryInterface As Type
 
 
-        For Each Sheet In ReportSheets
+        For Each Sheet In CVReportSheets
 
             If Sheet.ThreadFor.Viewers IsNot Nothing AndAlso Sheet.ThreadFor.Viewers.Count > 0 Then
 
                 For Each Panel In Sheet.ThreadFor.Viewers
-                    If Panel.Panels IsNot Nothing AndAlso Panel.Panels.Count > 0 Then
+                    If Panel.SmartPanels IsNot Nothing AndAlso Panel.SmartPanels.Count > 0 Then
 
-                        For Each aSmartPanel In Panel.Panels
+                        For Each aSmartPanel In Panel.SmartPanels
 
                             If aSmartPanel.Controls.Count > 0 Then
 

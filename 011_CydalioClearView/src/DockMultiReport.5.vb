@@ -9,9 +9,9 @@ Partial Public Class DockMultiReport
 
             Dim mySheets As New ReportSheetTypes
 
-            If Me.Sheets.Count > 0 Then
+            If Me.CVReportSheets.Count > 0 Then
 
-                For Each mySheet As SheetSource In Me.Sheets
+                For Each mySheet As SheetSource In Me.CVReportSheets
                     mySheets.Add(mySheet)
                 Next
 
@@ -35,9 +35,9 @@ Partial Public Class DockMultiReport
 
             Dim mySheets As New ReportSheetTypes
 
-            If Me.Sheets.Count > 0 Then
+            If Me.CVReportSheets.Count > 0 Then
 
-                For Each mySheet As SheetSource In Me.Sheets
+                For Each mySheet As SheetSource In Me.CVReportSheets
                     mySheets.Add(mySheet)
                 Next
 
@@ -75,11 +75,11 @@ Partial Public Class DockMultiReport
             isSameSource = String.Equals(mvarSolutionFile.Header.FileName, MySource.Header.FileName)
         End If
 
-        If Me.Sheets.Count > 0 Then
+        If Me.CVReportSheets.Count > 0 Then
 
             mySheets = New Solutions.ReportSheetTypes
 
-            For Each mySheetSource As SheetSource In Me.Sheets
+            For Each mySheetSource As SheetSource In Me.CVReportSheets
 
                 ''Now this can contain parts of kind smartpanels
                 Dim mySheet As New Solutions.ReportSheetType(mySheetSource.Text, Me.ReportType)
@@ -171,7 +171,7 @@ Partial Public Class DockMultiReport
 
                         If myReportSheet.Groups.Count > 0 Then
 
-                            For Each mySheetItem As SheetSource In Me.Sheets
+                            For Each mySheetItem As SheetSource In Me.CVReportSheets
 
                                 ' SheetCode was written from SheetKey.ToString during this save,
                                 ' so this pairs each stored sheet with its live sheet.

@@ -40,9 +40,9 @@ Partial Public Class DockMultiReport
             If solutionFile IsNot Nothing Then
                 Dim changesOccured As Boolean = False
                 ' A report with no sheet tabs saves nothing and returns an empty string.
-                If Me.SheetSources.TabPages.Count > 0 Then
+                If Me.TabMain.TabPages.Count > 0 Then
                     Dim newSheets As Cydalio.Solutions.ReportSheetTypes = New Cydalio.Solutions.ReportSheetTypes()
-                    For Each sheetSource As SheetSource In Me.SheetSources.TabPages
+                    For Each sheetSource As SheetSource In Me.TabMain.TabPages
                         'POST: Save the sheet back 
                         Dim newSheet As Cydalio.Solutions.ReportSheetType = New Cydalio.Solutions.ReportSheetType(sheetSource.Text, Me.GetNext)
                         newSheet.SortOrder = sheetSource.ColumnOrder
@@ -62,11 +62,11 @@ Partial Public Class DockMultiReport
                             For Each smartPanelGrouping As Cydalio.Win.Controls.SmartPanelViewer In sheetSource.PanelGrouper.Panels
                                 ' Groupings without panels are left out of the saved sheet,
                                 ' while a sheet with no saved groups is still added.
-                                If smartPanelGrouping.Panels IsNot Nothing AndAlso smartPanelGrouping.Panels.Count > 0 Then
+                                If smartPanelGrouping.SmartPanels IsNot Nothing AndAlso smartPanelGrouping.SmartPanels.Count > 0 Then
                                     Dim newGroup As Cydalio.Solutions.ReportGroupType = New Cydalio.Solutions.ReportGroupType(smartPanelGrouping.Name)
                                     newGroup.SortOrder = CInt(smartPanelGrouping.ColumnOrder)
 
-                                    For Each panel As Cydalio.Win.Controls.SmartPanel In smartPanelGrouping.Panels
+                                    For Each panel As Cydalio.Win.Controls.SmartPanel In smartPanelGrouping.SmartPanels
                                         Dim panelType As Cydalio.Solutions.ReportPanelType = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.WebBrowser, Nothing, panel.Name, Cydalio.Solutions.QueryUsageMode.ReportGroup)
                                         'Set the properties of panel and assign the query of grid to panel
                                         panelType.ValueChoice = panel.Layouts(0).ValueChoice
@@ -112,7 +112,7 @@ Partial Public Class DockMultiReport
                         If srf IsNot Nothing AndAlso srf.ReportSheets.Count > 0 Then
                             For Each reportSheet As Cydalio.Solutions.ReportSheet In srf.ReportSheets
                                 If reportSheet.ReportGroups.Count > 0 Then
-                                    For Each sheetSource As SheetSource In Me.SheetSources.TabPages
+                                    For Each sheetSource As SheetSource In Me.TabMain.TabPages
                                         If String.Equals(reportSheet.PanelSheet, CStr(sheetSource.Tag)) Then
                                             For Each reportGroup As Cydalio.Solutions.ReportGroup In reportSheet.ReportGroups
                                                 For Each smartPanelGrouping As Cydalio.Win.Controls.SmartPanelViewer In sheetSource.PanelGrouper.Panels
@@ -121,7 +121,7 @@ Partial Public Class DockMultiReport
                                                     ' search.
                                                     If Not String.IsNullOrEmpty(smartPanelGrouping.Name) AndAlso String.Equals(reportGroup.Name, smartPanelGrouping.Name) Then
                                                         For Each reportPanel As Cydalio.Solutions.ReportPanel In reportGroup.ReportPanels
-                                                            For Each panel As Cydalio.Win.Controls.SmartPanel In smartPanelGrouping.Panels
+                                                            For Each panel As Cydalio.Win.Controls.SmartPanel In smartPanelGrouping.SmartPanels
                                                                 ' Panels are paired by PanelName, not Name, and an
                                                                 ' empty PanelName never matches.
                                                                 Dim panelMatches As Boolean = Not String.IsNullOrEmpty(panel.PanelName) AndAlso String.Equals(reportPanel.PanelName, panel.PanelName)

@@ -26,7 +26,7 @@ Partial Public Class PowerWindow
             ' CType throws if the current panel is not a SmartPanel; a missing panel stays Nothing
             ' and counts as no table.
             smartPanel = CType(Me.CurrentPanel, SmartPanel)
-            isTable = Not smartPanel Is Nothing AndAlso smartPanel.Items.Count > 0
+            isTable = Not smartPanel Is Nothing AndAlso smartPanel.Controls.Count > 0
 
             If isTable Then
                 If Not Me.PivotTable Is Nothing Then

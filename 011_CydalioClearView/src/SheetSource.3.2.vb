@@ -77,8 +77,8 @@ Partial Public Class SheetSource
                 ' Every control in PanelContainer is cast to SmartPanelViewer; any other control
                 ' type there throws.
                 For Each Ctrl As SmartPanelViewer In PanelContainer.Controls
-                    If Ctrl.Panels IsNot Nothing AndAlso Ctrl.Panels.Count > 0 Then
-                        For Each SelPanel As SmartPanel In Ctrl.Panels
+                    If Ctrl.SmartPanels IsNot Nothing AndAlso Ctrl.SmartPanels.Count > 0 Then
+                        For Each SelPanel As SmartPanel In Ctrl.SmartPanels
                             ' Case-insensitive, so names differing only in case count as taken.
                             If SelPanel.Text.ToUpper().Equals(MyName.ToUpper()) Then
                                 ValidName = False
@@ -124,8 +124,8 @@ Partial Public Class SheetSource
             Return
         End If
 
-        If MyViewer.Panels.Count > 0 Then
-            For ColumnCounter = 0 To MyViewer.Panels.Count - 1
+        If MyViewer.SmartPanels.Count > 0 Then
+            For ColumnCounter = 0 To MyViewer.SmartPanels.Count - 1
             Next
         End If
 
@@ -170,11 +170,11 @@ Partial Public Class SheetSource
 
         NewPanel.CloseButtonVisible = True
 
-        MyViewer.Panels.Add(NewPanel)
+        MyViewer.SmartPanels.Add(NewPanel)
 
-        If MyViewer.Panels IsNot Nothing Then
+        If MyViewer.SmartPanels IsNot Nothing Then
             ' A single panel needs no arranging.
-            If MyViewer.Panels.Count > 1 Then
+            If MyViewer.SmartPanels.Count > 1 Then
                 MyViewer.ArrangePanels()
             End If
         End If
@@ -202,7 +202,7 @@ Partial Public Class SheetSource
         ' With MyFire False the group is deleted without asking.
         If MyFire Then
             ErrorMsg = "The selected Panelgroup will be deleted permanently." & vbCrLf
-            ErrorMsg = ErrorMsg & "The Panelgroup has " & MyViewer.Panels.Count.ToString & " panel(s) inside." & vbCrLf
+            ErrorMsg = ErrorMsg & "The Panelgroup has " & MyViewer.SmartPanels.Count.ToString & " panel(s) inside." & vbCrLf
             ErrorMsg = ErrorMsg & "Are you sure ?"
 
             ' No is the default button, so pressing Enter keeps the group.
@@ -211,8 +211,8 @@ Partial Public Class SheetSource
             End If
         End If
 
-        If MyViewer.Panels.Count > 0 Then
-            For Each CtrlElt As SmartPanel In MyViewer.Panels
+        If MyViewer.SmartPanels.Count > 0 Then
+            For Each CtrlElt As SmartPanel In MyViewer.SmartPanels
 
                 If CtrlElt.Controls.Count > 0 Then
                     ' Matches only when the first child's direct base type is PivotTable;
@@ -252,8 +252,8 @@ Partial Public Class SheetSource
         MyViewer = CType(PanelContainer.ActiveControl, SmartPanelViewer)
 
         If MyViewer IsNot Nothing Then
-            If MyViewer.Panels.Count > 0 Then
-                OnSmartPanelChanged(MyViewer.Panels(0), EventArgs.Empty)
+            If MyViewer.SmartPanels.Count > 0 Then
+                OnSmartPanelChanged(MyViewer.SmartPanels(0), EventArgs.Empty)
             End If
         End If
     End Sub

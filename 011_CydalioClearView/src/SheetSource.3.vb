@@ -85,11 +85,11 @@ Partial Public Class SheetSource
     End Sub
     Public Overloads Overrides Sub RefreshAll(ByRef mySmartPanelViewer As SmartPanelViewer)
         If mySmartPanelViewer Is Nothing Then Exit Sub
-        If mySmartPanelViewer.SmartPanelCollection Is Nothing Then Exit Sub
-        If mySmartPanelViewer.SmartPanelCollection.Count <= 0 Then Exit Sub
+        If mySmartPanelViewer.SmartPanels Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanels.Count <= 0 Then Exit Sub
 
         Dim mySmartPanel As SmartPanel
-        For Each mySmartPanel In mySmartPanelViewer.SmartPanelCollection
+        For Each mySmartPanel In mySmartPanelViewer.SmartPanels
             RefreshAll(mySmartPanel)
         Next
     End Sub
@@ -97,8 +97,8 @@ Partial Public Class SheetSource
     Public Overloads Overrides Sub RefreshAll(ByRef mySmartPanel As SmartPanel, Optional ByVal MyParametersOnly As Boolean = False)
         Dim myInterface As Type
 
-        If Not mySmartPanel.Item(0) Is Nothing Then
-            myInterface = mySmartPanel.Item(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
+        If Not mySmartPanel.Controls(0) Is Nothing Then
+            myInterface = mySmartPanel.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
 
             If Not myInterface Is Nothing Then
                 If myInterface.IsInterface Then
@@ -116,8 +116,8 @@ Partial Public Class SheetSource
         Dim myInterface As Type
         Dim myIsValid As Boolean
 
-        If Not mySmartPanel.Item(0) Is Nothing Then
-            myInterface = mySmartPanel.Item(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
+        If Not mySmartPanel.Controls(0) Is Nothing Then
+            myInterface = mySmartPanel.Controls(0).GetType.GetInterface(GetType(Cydalio.Solutions.IQuery).FullName)
 
             If Not myInterface Is Nothing Then
                 If myInterface.IsInterface Then
@@ -132,17 +132,17 @@ Partial Public Class SheetSource
             End If
         End If
 
-        Call Me.ExecuteQuery(CType(mySmartPanel.Item(0), Cydalio.Solutions.IQuery))
+        Call Me.ExecuteQuery(CType(mySmartPanel.Controls(0), Cydalio.Solutions.IQuery))
 
     End Sub
 
     Overloads Overrides Sub Execute(ByRef mySmartPanelViewer As Win.Controls.SmartPanelViewer)
         If mySmartPanelViewer Is Nothing Then Exit Sub
-        If mySmartPanelViewer.SmartPanelCollection Is Nothing Then Exit Sub
-        If mySmartPanelViewer.SmartPanelCollection.Count <= 0 Then Exit Sub
+        If mySmartPanelViewer.SmartPanels Is Nothing Then Exit Sub
+        If mySmartPanelViewer.SmartPanels.Count <= 0 Then Exit Sub
 
         Dim mySmartPanel As SmartPanel
-        For Each mySmartPanel In mySmartPanelViewer.SmartPanelCollection
+        For Each mySmartPanel In mySmartPanelViewer.SmartPanels
             ' MyParametersOnly takes its default of False here, so the empty-query early exit in
             ' the single-panel Execute never applies to this loop.
             Call Me.Execute(mySmartPanel)

@@ -75,7 +75,7 @@ Partial Public Class SheetSource
             End If
         End If
 
-        PanelCount = PV.Panels.Count
+        PanelCount = PV.SmartPanels.Count
 
         ' When this is the viewer's only panel, the whole group is removed instead of leaving
         ' an empty viewer.
@@ -88,18 +88,18 @@ Partial Public Class SheetSource
             Exit Sub
         End If
 
-        PV.Panels.Remove(MyPanel)
+        PV.SmartPanels.Remove(MyPanel)
 
         If PV Is Nothing Then
             Exit Sub
         End If
 
-        If PV.Panels.Count <= 0 Then
+        If PV.SmartPanels.Count <= 0 Then
             Exit Sub
         End If
 
         ' The first remaining panel is made active by raising its Enter handler directly.
-        SmartPanel_Enter(PV.Panels(0), EventArgs.Empty)
+        SmartPanel_Enter(PV.SmartPanels(0), EventArgs.Empty)
 
     End Sub
     Public Overrides ReadOnly Property PivotGraphSettings() As Cydalio.Common.Graph.PivotGraphSettings

@@ -88,7 +88,7 @@ Partial Public Class SheetSource
 
         End If
 
-        MyPanel = mvarOwnerDocument.Panels(MyPivotGraphQuery.PanelID)
+        MyPanel = mvarOwnerDocument.GetPanelByPanelID(MyPivotGraphQuery.PanelID)
 
         If MyPanel Is Nothing Then
 
@@ -96,7 +96,7 @@ Partial Public Class SheetSource
 
         End If
 
-        If MyPanel.Items.Count <= 0 Then
+        If MyPanel.Controls.Count <= 0 Then
 
             Exit Sub
 
@@ -104,10 +104,10 @@ Partial Public Class SheetSource
 
         Select Case True
 
-            Case MyPanel.Items(0).GetType() Is GetType(PivotTable) OrElse _
-                 MyPanel.Items(0).GetType().BaseType Is GetType(PivotTable)
+            Case MyPanel.Controls(0).GetType() Is GetType(PivotTable) OrElse _
+                 MyPanel.Controls(0).GetType().BaseType Is GetType(PivotTable)
 
-                MyPivotTable = CType(MyPanel.Items(0), PivotTable)
+                MyPivotTable = CType(MyPanel.Controls(0), PivotTable)
 
                 ' An unknown UniqueName stops the call without a message.
                 MyPivotMeasure = MyPivotTable.GetMeasure(MyPivotGraphQuery.UniqueName)
@@ -170,7 +170,7 @@ Partial Public Class SheetSource
 
                     MyPivotGraph.Add(mvarCurrentPanel)
 
-                    mvarCurrentPanel.Items.Add(MyPivotGraph)
+                    mvarCurrentPanel.Controls.Add(MyPivotGraph)
 
                     MyPivotGraph.Refresh()
 
@@ -178,10 +178,10 @@ Partial Public Class SheetSource
 
                 End If
 
-            Case MyPanel.Items(0).GetType() Is GetType(RankTrendTable) OrElse _
-                 MyPanel.Items(0).GetType().BaseType Is GetType(RankTrendTable)
+            Case MyPanel.Controls(0).GetType() Is GetType(RankTrendTable) OrElse _
+                 MyPanel.Controls(0).GetType().BaseType Is GetType(RankTrendTable)
 
-                MyRankTrendTable = CType(MyPanel.Items(0), RankTrendTable)
+                MyRankTrendTable = CType(MyPanel.Controls(0), RankTrendTable)
 
                 ' The cloned setting and the whole query are handed to the table, which reads
                 ' its own fields from the query.
@@ -211,7 +211,7 @@ Partial Public Class SheetSource
 
                     MyRankTrendTableGraph.Add(mvarCurrentPanel)
 
-                    mvarCurrentPanel.Items.Add(MyRankTrendTableGraph)
+                    mvarCurrentPanel.Controls.Add(MyRankTrendTableGraph)
 
                     MyRankTrendTableGraph.Refresh()
 
@@ -219,10 +219,10 @@ Partial Public Class SheetSource
 
                 End If
 
-            Case MyPanel.Items(0).GetType() Is GetType(SegmentationControl) OrElse _
-                 MyPanel.Items(0).GetType().BaseType Is GetType(SegmentationControl)
+            Case MyPanel.Controls(0).GetType() Is GetType(SegmentationControl) OrElse _
+                 MyPanel.Controls(0).GetType().BaseType Is GetType(SegmentationControl)
 
-                MySegmentationControl = CType(MyPanel.Items(0), SegmentationControl)
+                MySegmentationControl = CType(MyPanel.Controls(0), SegmentationControl)
 
                 ' Same flow as the rank/trend branch: setting chosen by query type, cloned
                 ' with fallback, then built by the control.
@@ -252,7 +252,7 @@ Partial Public Class SheetSource
 
                     MyFrequencyDistributionChart.Add(mvarCurrentPanel)
 
-                    mvarCurrentPanel.Items.Add(MyFrequencyDistributionChart)
+                    mvarCurrentPanel.Controls.Add(MyFrequencyDistributionChart)
 
                     MyFrequencyDistributionChart.Refresh()
 

@@ -23,7 +23,7 @@ Partial Public Class SheetSource
                 Exit Sub
         End Select
 
-        Dim mvarPanel As SmartPanel = mvarOwnerDocument.Panels.FindUniqueKey(MyPivotGraphQuery.PanelID)
+        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID.FindUniqueKey(MyPivotGraphQuery.PanelID)
 
         Select Case True
             Case mvarPanel Is Nothing
@@ -76,7 +76,7 @@ Partial Public Class SheetSource
                 Exit Sub
         End Select
 
-        Dim mvarPanel As SmartPanel = mvarOwnerDocument.Panels.FindUniqueKey(MyPivotGraphQuery.PanelID)
+        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID.FindUniqueKey(MyPivotGraphQuery.PanelID)
 
         Select Case True
             Case mvarPanel Is Nothing

@@ -78,19 +78,19 @@ Partial Public Class SheetSource
 
             ' With no sheets, the setter exits before the owner's schema is changed, so the
             ' getter keeps the old value.
-            If CVMultiReport.ReportSheets Is Nothing OrElse CVMultiReport.ReportSheets.Count <= 0 Then Exit Property
+            If CVMultiReport.CVReportSheets Is Nothing OrElse CVMultiReport.CVReportSheets.Count <= 0 Then Exit Property
 
             CVMultiReport.ColorSchema = value
 
             ' The scheme is applied to every sheet of the owner, not only this one, and to
             ' each panel on each sheet.
-            For Each MyViewer As SmartPanelViewer In CVMultiReport.ReportSheets
+            For Each MyViewer As SmartPanelViewer In CVMultiReport.CVReportSheets
 
                 MyViewer.ColorSchema = value
 
-                If MyViewer.Panels IsNot Nothing AndAlso MyViewer.Panels.Count > 0 Then
+                If MyViewer.SmartPanels IsNot Nothing AndAlso MyViewer.SmartPanels.Count > 0 Then
 
-                    For Each MyPanel In MyViewer.Panels
+                    For Each MyPanel In MyViewer.SmartPanels
 
                         MyPanel.ColorSchema = value
 
@@ -205,7 +205,7 @@ Partial Public Class SheetSource
         Get
             If ReportSheetType <> ReportSheetTypeEnum.ReportSheet Then Return False
             ' At least one sheet must always remain, so removal needs two or more.
-            Return CVMultiReport.ReportSheets.Count > 1
+            Return CVMultiReport.CVReportSheets.Count > 1
 
         End Get
 
