@@ -24,7 +24,7 @@ Partial Public Class DockMultiReport
         OnRaiseCurrentEvent(CVDocumentEvents.LoadingRequested, Nothing)
 
         ' With no sheets, no sheet macros run, but both document events are still raised.
-        NoError = ReportSheets.Count > 0
+        NoError = CVReportSheets.Count > 0
 
         If NoError = True Then
 

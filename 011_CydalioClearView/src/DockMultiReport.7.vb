@@ -49,7 +49,7 @@ Partial Public Class DockMultiReport : Inherits CVMultiReport
                 End If
             End If
 
-            Form = Me.MdiParent
+            Form = Me.OwnerForm
             If Form IsNot Nothing Then
                 Dim MdiType As Type = Form.GetType().GetInterface(GetType(IImageList).FullName)
                 If MdiType IsNot Nothing AndAlso MdiType.IsInterface Then
@@ -94,7 +94,7 @@ Partial Public Class DockMultiReport : Inherits CVMultiReport
                 End If
             End If
 
-            Form = Me.MdiParent
+            Form = Me.OwnerForm
             If Form IsNot Nothing Then
                 Dim MdiType As Type = Form.GetType().GetInterface(GetType(ILicense).FullName)
                 If MdiType IsNot Nothing AndAlso MdiType.IsInterface Then
@@ -140,7 +140,7 @@ Partial Public Class DockMultiReport : Inherits CVMultiReport
                 End If
             End If
 
-            F = Me.MdiParent
+            F = Me.OwnerForm
             If F IsNot Nothing Then
                 Dim MdiType As Type = F.GetType().GetInterface(GetType(IColorSchema).FullName)
                 If MdiType IsNot Nothing AndAlso MdiType.IsInterface Then
@@ -171,24 +171,24 @@ Partial Public Class DockMultiReport : Inherits CVMultiReport
             ' ribbon style unchanged, but the sheets below still receive Value.
             Select Case CType(Value, ColorSchemaEnum)
                 Case ColorSchemaEnum.Office2007Black
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
                 Case ColorSchemaEnum.Office2007Silver
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
                 Case ColorSchemaEnum.Office2007Teal
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
                 Case ColorSchemaEnum.Office2010Black
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Black
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Black
                 Case ColorSchemaEnum.Office2010Blue
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Blue
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Blue
                 Case ColorSchemaEnum.Office2010Silver
-                    Ribbon.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2010Silver
 
             End Select
 
-            If Ribbon.TabPages.Count > 0 Then
+            If TabMain.TabPages.Count > 0 Then
                 ' Every tab page must be a SheetSource, or the For Each cast throws
                 ' InvalidCastException.
-                For Each Sheet As SheetSource In Ribbon.TabPages
+                For Each Sheet As SheetSource In TabMain.TabPages
                     Sheet.ColorSchema = Value
                 Next
             End If

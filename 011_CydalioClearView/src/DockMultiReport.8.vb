@@ -20,7 +20,7 @@ Partial Public Class DockMultiReport
             Dim ty As Type
             Dim pgs As PivotGraphSettings
 
-            f = Me.MdiParent
+            f = Me.OwnerForm
             If Not f Is Nothing Then
                 ' GetInterface matches the interface's full name (ToString includes the
                 ' namespace), so a type is returned only when this form's class implements it.
@@ -70,7 +70,7 @@ Partial Public Class DockMultiReport
             Dim ty As Type
             Dim pgs As PivotGraphSetting
 
-            f = Me.MdiParent
+            f = Me.OwnerForm
             If Not f Is Nothing Then
                 ty = f.GetType.GetInterface(GetType(IPivotGraphSettings).ToString)
                 If ty IsNot Nothing AndAlso ty.IsInterface Then

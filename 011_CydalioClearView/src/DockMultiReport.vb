@@ -102,8 +102,8 @@ Partial Public Class DockMultiReport
 
     Public Overrides ReadOnly Property CurrentSheet() As CVReportSheet
         Get
-            If SheetSource.CurrentSheet IsNot Nothing Then
-                Return SheetSource.CurrentSheet
+            If TabMain.SelectedTab IsNot Nothing Then
+                Return TabMain.SelectedTab
             Else
                 Return Nothing
             End If
@@ -135,10 +135,10 @@ Partial Public Class DockMultiReport
             End If
 
             If Not mySheet Is Nothing Then
-                SheetSource.Sheets.Remove(mySheet)
+                TabMain.TabPages.Remove(mySheet)
                 ' Selection moves to the first sheet, and listeners are then told the active sheet
                 ' changed.
-                SheetSource.CurrentIndex = 0
+                TabMain.SelectedIndex = 0
 
                 OnRaiseCurrentEvent(CVDocumentEvents.ActiveSheetChanged, Nothing)
             End If
@@ -165,7 +165,7 @@ Partial Public Class DockMultiReport
             IsNotFound = (mySheet IsNot Nothing)
 
             If IsNotFound Then
-                For Each Sheet As CVReportSheet In SheetSource.Sheets
+                For Each Sheet As CVReportSheet In TabMain.TabPages
                     If mySheet IsNot Sheet Then
                         mySheetsToDelete.Add(Sheet)
                     End If
@@ -179,12 +179,12 @@ Partial Public Class DockMultiReport
                 IsNotFound = Sheets.MoveNext
                 While IsNotFound
                     If Sheets.Current IsNot Nothing Then
-                        SheetSource.Sheets.Remove(DirectCast(Sheets.Current, CVReportSheet))
+                        TabMain.TabPages.Remove(DirectCast(Sheets.Current, CVReportSheet))
                     End If
                     IsNotFound = Sheets.MoveNext
                 End While
 
-                SheetSource.CurrentIndex = 0
+                TabMain.SelectedIndex = 0
                 OnRaiseCurrentEvent(CVDocumentEvents.ActiveSheetChanged, Nothing)
             End If
         Catch ex As Exception
@@ -199,10 +199,10 @@ Partial Public Class DockMultiReport
         If ThisDocumentIsNotFromSolution() Then
             Dim CurrentSheetIsNothing As Boolean = (MyCurrentSheet Is Nothing)
             If Not CurrentSheetIsNothing Then
-                SheetSource.Sheets.Remove(MyCurrentSheet)
+                TabMain.TabPages.Remove(MyCurrentSheet)
             Else
                 CurrentSheet = Me.CurrentSheet
-                SheetSource.Sheets.Remove(CurrentSheet)
+                TabMain.TabPages.Remove(CurrentSheet)
             End If
         End If
         DeleteSheet = True
@@ -211,11 +211,11 @@ Partial Public Class DockMultiReport
         Dim NewSheet As New SheetSource(Me, MyReportSheet)
         NewSheet.Name = MyReportSheet.Text
         NewSheet.Text = MyReportSheet.Caption
-        SheetSource.Controls.Add(NewSheet)
+        TabMain.Controls.Add(NewSheet)
         NewSheet.InitialiseControls()
         If MyShow Then
             ' By default the sheet is added without becoming current.
-            SheetSource.CurrentSheet = NewSheet
+            TabMain.SelectedTab = NewSheet
         End If
         Return NewSheet
     End Function
@@ -231,11 +231,11 @@ Partial Public Class DockMultiReport
                     ' set here, unlike AddSheet.
                     Dim NewSheet As New SheetSource(Me, NewReportSheet)
                     NewSheet.Name = NewReportSheet.Text
-                    SheetSource.Controls.Add(NewSheet)
+                    TabMain.Controls.Add(NewSheet)
 
                     NewSheet.InitialiseControls()
 
-                    SheetSource.CurrentSheet = NewSheet
+                    TabMain.SelectedTab = NewSheet
                     NewSheet.Refresh()
                 End If
             End If
@@ -249,24 +249,24 @@ Partial Public Class DockMultiReport
             ' An unmatched colour scheme leaves VisualStyle unchanged.
             Select Case Me.ColorSchema
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Classic
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.Classic
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Classic
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Office2003
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.Office2003
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2003
                 Case Cydalio.Common.Constants.ColorSchemaEnum.OfficeXP
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.OfficeXP
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.OfficeXP
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Blue
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Blue
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Black
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Black
                 Case Cydalio.Common.Constants.ColorSchemaEnum.Office2007Silver
-                    SheetSource.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
+                    TabMain.VisualStyle = C1.Win.C1Command.VisualStyle.Office2007Silver
             End Select
         Catch ex As Exception
         End Try
 
         ' Existing sheets are cleared, so calling this again replaces the sheets rather than
         ' appending.
-        SheetSource.Sheets.Clear()
+        TabMain.TabPages.Clear()
 
         For Each ReportSheetType As ReportSheetType In MyReportSheetTypes
             AddSheet(ReportSheetType)
