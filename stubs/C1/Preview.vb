@@ -407,6 +407,15 @@ Namespace C1.C1Preview
         Public Property CreationTime As Date = Date.Now
     End Class
 
+    ' Document attributes the program sets before it builds a preview; kept as settings.
+    Public Class DocumentAttributes
+        Public ReadOnly Property RecordInfo As New RecordInfoAttribute()
+    End Class
+
+    Public Class RecordInfoAttribute
+        Public Property Enabled As Boolean
+    End Class
+
     Public Class C1Page
         Public Property Index As Integer
         Public ReadOnly Property Fragments As New List(Of RenderFragment)
@@ -429,6 +438,7 @@ Namespace C1.C1Preview
         Public ReadOnly Property Body As New RenderArea()
         Public ReadOnly Property PageLayouts As New PageLayouts()
         Public ReadOnly Property DocumentInfo As New DocumentInfo()
+        Public ReadOnly Property Attributes As New DocumentAttributes()
         Public ReadOnly Property Style As New Style()
         Public ReadOnly Property Pages As New List(Of C1Page)
         Public Property DefaultUnit As UnitTypeEnum = UnitTypeEnum.Inch
