@@ -641,4 +641,64 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Data bars "
+
+    ''' <summary>
+    ''' Paints a data cell of a measure whose data bar is set (for its series or for the whole
+    ''' set): the cell's background, a bar in the bar's colours as long as the cell's share of the
+    ''' greatest value (of its column for a series, of all the measure's cells for a set), then the
+    ''' cell's text over it. Other cells paint as the grid paints them.
+    ''' </summary>
+    Protected Overrides Sub OnOwnerDrawCell(ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs)
+        MyBase.OnOwnerDrawCell(e)
+        If mvarCellSet Is Nothing OrElse e.Row < mvarStartRow OrElse e.Col < mvarStartColumn Then Exit Sub
+        Dim MyMeasure As Cydalio.Olap.Data.PivotMeasure = Me.GetPivotMeasure(e.Row, e.Col)
+        If MyMeasure Is Nothing OrElse Not MyMeasure.PivotDataBar.Valid Then Exit Sub
+        Dim MyValue As Object = Me.GetCellValue(e.Row, e.Col)
+        If MyValue Is Nothing OrElse Not IsNumeric(MyValue) Then Exit Sub
+        Dim MyMax As Double = Me.GetDataBarMaximum(MyMeasure, If(MyMeasure.PivotDataBar.Type = Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Series, e.Col, -1))
+        If MyMax = 0 Then Exit Sub
+        e.DrawCell(C1.Win.C1FlexGrid.DrawCellFlags.Background Or C1.Win.C1FlexGrid.DrawCellFlags.Border)
+        Dim MyBar As Rectangle = e.Bounds
+        MyBar.Width = CInt(MyBar.Width * Math.Abs(CDbl(MyValue)) / MyMax)
+        MyBar.Inflate(-2, -2)
+        Using MyBorder As New SolidBrush(MyMeasure.PivotDataBar.BorderColor), MyFill As New SolidBrush(MyMeasure.PivotDataBar.Color)
+            e.Graphics.FillRectangle(MyBorder, MyBar)
+            MyBar.Inflate(-1, -1)
+            e.Graphics.FillRectangle(MyFill, MyBar)
+        End Using
+        e.DrawCell(C1.Win.C1FlexGrid.DrawCellFlags.Content)
+        e.Handled = True
+    End Sub
+
+    ''' <summary>
+    ''' The greatest absolute value of a measure's data cells, in one column (MyColumn) or in all
+    ''' (-1); kept for the cell set shown, so a repaint does not read the grid again.
+    ''' </summary>
+    Private Function GetDataBarMaximum(ByVal MyMeasure As Cydalio.Olap.Data.PivotMeasure, ByVal MyColumn As Integer) As Double
+        If mvarDataBarCellSet IsNot mvarCellSet Then
+            mvarDataBarMaximum.Clear()
+            mvarDataBarCellSet = mvarCellSet
+        End If
+        Dim MyKey As String = MyMeasure.Name & "|" & MyColumn.ToString()
+        If Not mvarDataBarMaximum.ContainsKey(MyKey) Then
+            Dim MyMax As Double = 0
+            For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
+                For MyCol As Integer = mvarStartColumn To Me.Cols.Count - 1
+                    If MyColumn >= 0 AndAlso MyCol <> MyColumn Then Continue For
+                    If Me.GetPivotMeasure(MyRow, MyCol) IsNot MyMeasure Then Continue For
+                    Dim MyValue As Object = Me.GetCellValue(MyRow, MyCol)
+                    If MyValue IsNot Nothing AndAlso IsNumeric(MyValue) Then MyMax = Math.Max(MyMax, Math.Abs(CDbl(MyValue)))
+                Next
+            Next
+            mvarDataBarMaximum(MyKey) = MyMax
+        End If
+        Return mvarDataBarMaximum(MyKey)
+    End Function
+
+    Private mvarDataBarCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet
+    Private ReadOnly mvarDataBarMaximum As New Dictionary(Of String, Double)
+
+#End Region
+
 End Class
