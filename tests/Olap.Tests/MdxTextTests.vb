@@ -59,4 +59,17 @@ Public Class MdxTextTests
         Assert.Equal("TopCount|(|{|[Date].[Year].MEMBERS ,|[Date].[2024]||},|10, |[Measures].[Sales]|)|", Set1.GetHeirarchyCommandWithFunction())
     End Sub
 
+    ' A saved filter condition names its connector and operator as the enumerations declare them
+    ' (OperatorLess, not one of the other names the value carries), and reads them back so.
+    <Fact>
+    Public Sub AFilterConditionIsWrittenAndReadUnderTheDeclaredNames()
+        Dim MyCondition As New ParserFilterCondition(Cydalio.Connectors.Olap.CVFunctionConnector.ExpressionAndNot, "Sales", Cydalio.Connectors.Olap.CVFunctionOperator.OperatorLess, "100")
+        Assert.Equal("ExpressionConnector:ExpressionAndNot;ItemName:Sales;Operator:OperatorLess;Expression:100;", MyCondition.BuildString())
+
+        Dim MyRead As New ParserFilterCondition()
+        Assert.True(MyRead.ParseString("ExpressionConnector:ExpressionAnd;ItemName:Sales;Operator:OperatorMore;Expression:100;"))
+        Assert.Equal(Cydalio.Connectors.Olap.CVFunctionConnector.ExpressionAnd, MyRead.FilterExpressionConnector)
+        Assert.Equal(Cydalio.Connectors.Olap.CVFunctionOperator.OperatorMore, MyRead.FilterOperator)
+    End Sub
+
 End Class
