@@ -413,6 +413,11 @@ Partial Public Class AdomdPivotTable
                 Me.RunDistributionAnalysis(MyObject)
             Case PivotTableOperations.Distribution_Remove
                 Me.RemoveDistributionAnalysis(MyObject)
+            Case PivotTableOperations.DataBars_None, PivotTableOperations.DataBars_Series, PivotTableOperations.DataBars_Set
+                ' The measure's data bar is switched off, or set for each series or for the whole set.
+                If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
+                CType(MyObject, Cydalio.Olap.Data.PivotMeasure).PivotDataBar.Type = If(MyOperation = PivotTableOperations.DataBars_Set, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Set, If(MyOperation = PivotTableOperations.DataBars_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None))
+                Me.Invalidate()
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove

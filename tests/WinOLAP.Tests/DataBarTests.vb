@@ -3,7 +3,7 @@ Imports Cydalio.Win.OLAP
 Imports Xunit
 
 ''' <summary>
-''' A measure whose data bar is set (a report's PivotDataBar) paints its data cells over the sample
+''' A measure whose data bar is set (the main window's DataBars_Set on the selected measure) paints its data cells over the sample
 ''' cube with a bar in the bar's colour, as long as the cell's share of the greatest value; the
 ''' headers paint as before.
 ''' </summary>
@@ -14,10 +14,10 @@ Public Class DataBarTests
         Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
             Dim MyMeasure As New PivotMeasure() With {.Name = "Sales Amount", .DataType = Data.DbType.Double}
-            MyMeasure.PivotDataBar.Type = IconSetAppliesEnum.ISA_Set
             MyMeasure.PivotDataBar.Color = Color.Red
             MyMeasure.PivotDataBar.BorderColor = Color.Red
             MyTable.PivotMeasures.Add(MyMeasure)
+            MyTable.DoThisOperation(PivotTableOperations.DataBars_Set, MyMeasure)
             MyTable.Dock = DockStyle.Fill
             MyTable.Cols(1).Width = 200
             MyForm.Show()
