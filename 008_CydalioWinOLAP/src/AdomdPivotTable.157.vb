@@ -19,11 +19,10 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
 
         selObjects = New Cydalio.OlapParser.ParserObjects()
 
-        Using filter As New DialogSelectFilterMembers(MyHierarchy, Me.Connection, True)
-            filter.Settings = Me.Settings
-            filter.MultipleSelection = True
-            filter.Execute()
-            If filter.Selected = True Then selObjects = CType(filter.ParserBuilder, Cydalio.OlapParser.ParserObjects)
+        Using filter As New DialogSelectFilterMembers(MyHierarchy, Me.ColorSchema, True)
+            filter.MultiSelect = True
+            filter.ShowDialog()
+            If filter.DialogOk = True Then selObjects = CType(filter.ParserObjects, Cydalio.OlapParser.ParserObjects)
         End Using
 
         If selObjects Is Nothing Then Return newFilter
@@ -31,13 +30,13 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
 
         ' Same replacement as above: the hierarchy's objects are removed before the new
         ' selection is added.
-        ParserBuilder.Filter.RemoveHierarchy(MyHierarchy)
+        ParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
         For Each parObj In selObjects
-            ParserBuilder.Filter.ParserObjects.Add(parObj)
+            ParserBuilder.FilterParser.AddParserObject(parObj)
         Next
-        ParserBuilder.Filter.KeepFilterMember = True
+        ParserBuilder.FilterParser.PrepareWhereMdx(True)
 
-        newFilter = CStr(mvarParserBuilder.AsMdx)
+        newFilter = CStr(mvarParserBuilder)
         Return newFilter
 
     End Function

@@ -424,6 +424,15 @@ Partial Public Class AdomdPivotTable
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
+            Case PivotTableOperations.ReplaceFilter
+                ' The members of a filter's hierarchy (given itself, as a filter member or as a pivot
+                ' filter) are picked again and take its place on the filter axis, and the table runs.
+                Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy)
+                If TypeOf MyObject Is Cydalio.OlapParser.ParserFilterMember Then MyHierarchy = CType(MyObject, Cydalio.OlapParser.ParserFilterMember).Hierarchy
+                If TypeOf MyObject Is Cydalio.Olap.Data.PivotFilter Then MyHierarchy = CType(MyObject, Cydalio.Olap.Data.PivotFilter).Heirarchy
+                If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+                Dim MyMdxCommand As String = Me.ReplaceFilter(MyHierarchy)
+                If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
             Case PivotTableOperations.RowAxisFunction_Edit, PivotTableOperations.RowAxisFunction_Remove, PivotTableOperations.ColumnAxisFunction_Edit, PivotTableOperations.ColumnAxisFunction_Remove
                 Me.DoAxisFunctionOperation(MyOperation, MyObject)
             Case Else
