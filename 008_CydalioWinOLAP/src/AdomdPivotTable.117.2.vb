@@ -33,7 +33,7 @@ Partial Public Class AdomdPivotTable
         If Me.QueryUsageMode = QueryUsageMode.Standard Then
             Try
                 Dim myAdomdCell As Microsoft.AnalysisServices.AdomdClient.Cell = Nothing
-                Dim mySv As Object = Me.Item(MyRow, MyColumn)
+                Dim mySv As Object = Me.GetUserData(MyRow, MyColumn)
                 Dim myMeasure As PivotMeasure
 
                 If Not mySv Is Nothing Then
@@ -48,7 +48,7 @@ Partial Public Class AdomdPivotTable
                 '--------------------------------------------------------------------
                 'get the measure on this cell to start
                 '--------------------------------------------------------------------
-                myMeasure = Cell(MyRow, MyColumn)
+                myMeasure = GetPivotMeasure(MyRow, MyColumn)
                 If myMeasure Is Nothing Then Return Nothing
 
                 myPivotCellNote = New PivotCellNote(MyRow, MyColumn, myMeasure.Name, _
@@ -93,10 +93,10 @@ Partial Public Class AdomdPivotTable
                 Return Nothing
             End Try
 
-        ElseIf Me.QueryUsageMode = QueryUsageMode.Static_Cell_Retrieval Then
+        ElseIf Me.QueryUsageMode = QueryUsageMode.SnapShot Then
             Try
                 Dim myStaticCell As StaticCell = Nothing
-                Dim mySv As Object = Me.Item(MyRow, MyColumn)
+                Dim mySv As Object = Me.GetUserData(MyRow, MyColumn)
                 Dim myMeasure As PivotMeasure
 
                 If Not mySv Is Nothing Then
@@ -106,7 +106,7 @@ Partial Public Class AdomdPivotTable
                 End If
                 If myStaticCell Is Nothing Then Return Nothing
 
-                myMeasure = Cell(MyRow, MyColumn)
+                myMeasure = GetPivotMeasure(MyRow, MyColumn)
                 If myMeasure Is Nothing Then Return Nothing
 
                 ' A static note is built without any member names.
