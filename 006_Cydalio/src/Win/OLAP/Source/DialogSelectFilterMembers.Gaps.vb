@@ -113,5 +113,11 @@ Namespace Win.OLAP.Source
             Next
         End Sub
 
+        ' A dialog opened without a loader call (New, MultiSelect, ShowDialog) lists its hierarchy's
+        ' levels as it loads; Initialize/Initialise callers have filled the tree already.
+        Private Sub OnDialogLoad(ByVal MySender As Object, ByVal e As EventArgs) Handles Me.Load
+            If tvAvailableMembers.Nodes.Count = 0 Then InitializeDialog(Me, False)
+        End Sub
+
     End Class
 End Namespace
