@@ -54,10 +54,10 @@ Public Class AdomdPivotCell
         Dim Result As Boolean
 
         'Cell band rows
-        RowCount = Owner.FixedRowCount
+        RowCount = Owner.Rows.Fixed
 
         'cell band cols
-        ColCount = Owner.FixedColCount
+        ColCount = Owner.Cols.Fixed
 
         'The measure of the cell
         mvarPivotMeasure = Owner.GetPivotMeasure(MyRow, MyColumn)

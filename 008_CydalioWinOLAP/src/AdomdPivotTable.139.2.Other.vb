@@ -63,4 +63,16 @@ Partial Public Class AdomdPivotTable
 
     End Function
 
+    Public Sub PrepareGraph(ByVal Mygraph As PivotGraph)
+        Mygraph.Name = "Himmo"
+        Mygraph.Caption = Mygraph.Name
+        Mygraph.UniqueName = "Himmo"
+        ' A fresh instance replaces any earlier graph data before it is rebuilt from the
+        ' segments.
+        Mygraph.PivotGraphData = PivotGraphData.CreateInstance
+        Mygraph.PivotGraphData.PrepareGraphData(Mygraph.XSegment, Mygraph.YSegment)
+
+        Me.PrepareMultiGraph(Mygraph)
+    End Sub
+
 End Class

@@ -10,17 +10,6 @@ Imports Cydalio.Connectors
 Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
-    Public Sub PrepareGraph(ByVal Mygraph As PivotGraph)
-        Mygraph.Name = "Himmo"
-        Mygraph.Caption = Mygraph.Name
-        Mygraph.UniqueName = "Himmo"
-        ' A fresh instance replaces any earlier graph data before it is rebuilt from the
-        ' segments.
-        Mygraph.PivotGraphData = PivotGraphData.CreateInstance
-        Mygraph.PivotGraphData.PrepareGraphData(Mygraph.XSegment, Mygraph.YSegment)
-
-        Me.PrepareMultiGraph(Mygraph)
-    End Sub
 
 
 

@@ -93,11 +93,6 @@ Partial Public Class AdomdPivotTable
         End If
         '===== END MEMBERS SECTION
 
-        'Display Cell Properties if present
-        If Not myPivotCell.PropertyList Is Nothing Then
-            MyString = MyString & myPivotCell.PropertyList.ToHtml()
-        End If
-
         Return MyString
     End Function
 #End Region

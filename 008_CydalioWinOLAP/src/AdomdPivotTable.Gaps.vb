@@ -715,4 +715,18 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Cell tooltips "
+
+    ''' <summary>
+    ''' Entering a data cell gives the table its tooltip (when the host form shows tooltips): the
+    ''' cell's measure, value and row and column members (GetToolStripString); other cells have none.
+    ''' </summary>
+    Protected Overrides Sub OnMeMouseEnterCell(ByVal MySender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+        If Not Me.ShowToolTips OrElse Me.C1SuperTooltip Is Nothing OrElse e.Row < 0 OrElse e.Col < 0 Then Exit Sub
+        Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = TryCast(Me.GetUserData(e.Row, e.Col), Microsoft.AnalysisServices.AdomdClient.Cell)
+        Me.C1SuperTooltip.SetToolTip(Me, If(MyCell Is Nothing, String.Empty, Me.GetToolStripString(MyCell, e.Row, e.Col)))
+    End Sub
+
+#End Region
+
 End Class
