@@ -729,4 +729,29 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Icon sets "
+
+    ''' <summary>
+    ''' The members an icon set's rules can be kept to (011's icon set rules dialog): those of the
+    ''' first hierarchy on the columns that is not the measures, as the shown cell set holds them.
+    ''' </summary>
+    Public Overrides Function GetIconSetMembers() As Cydalio.Connectors.Olap.Members
+        Dim MyMembers As New Cydalio.Connectors.Olap.Members()
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 OrElse MyCube Is Nothing Then Return MyMembers
+        Dim MyHierarchy As String = Nothing
+        For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(0).Positions
+            For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then Continue For
+                Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
+                If MyCubeMember Is Nothing Then Continue For
+                If MyHierarchy Is Nothing Then MyHierarchy = MyCubeMember.Hierarchy.UniqueName
+                If MyCubeMember.Hierarchy.UniqueName = MyHierarchy AndAlso Not MyMembers.Exists(Function(M) M.UniqueName = MyCubeMember.UniqueName) Then MyMembers.Add(MyCubeMember)
+            Next
+        Next
+        Return MyMembers
+    End Function
+
+#End Region
+
 End Class
