@@ -69,7 +69,7 @@ Public Class FormDrillThrough
 
             ' If this fails, DrillThroughTable stays Nothing. The export and max-rows handlers
             ' check for that, and ExecuteQuery's own catch absorbs the call.
-            Me.DrillThroughTable = SourceHelper.GetDrillThroughTable(MyPivotTable, MyAction)
+            Me.DrillThroughTable = Cydalio.Win.OLAP.AdomdDrillThroughTable.CreateInstance(MyPivotTable, MyAction)
 
             ' Read once here, from the designer's Office2010Black style. Setting ColorSchema later
             ' changes only the form, not the table.
