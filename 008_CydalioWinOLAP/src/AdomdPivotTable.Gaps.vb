@@ -754,4 +754,27 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Drag and drop "
+
+    ''' <summary>
+    ''' A cube object dropped (from the cube browser) on a header cell joins the axis that shows
+    ''' that header's member, as the cube browser's add to rows/columns requests do
+    ''' (DoDimensionSourceRequest); a drop elsewhere adds nothing.
+    ''' </summary>
+    Protected Overrides Sub DropItemOnPivotTable(ByVal MyDataObject As Object)
+        If MyDataObject Is Nothing Then Exit Sub
+        Dim MyHit As C1.Win.C1FlexGrid.HitTestInfo = Me.HitTest(Me.PointToClient(Control.MousePosition))
+        If MyHit.Row < 0 OrElse MyHit.Column < 0 Then Exit Sub
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(Me.GetUserData(MyHit.Row, MyHit.Column), Microsoft.AnalysisServices.AdomdClient.Member)
+        If MyMember Is Nothing Then Exit Sub
+        Select Case Me.GetTableAxisIndex(MyMember)
+            Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow
+                Me.DoDimensionSourceRequest(CubeObjectsSourceEnum.AddToRow, MyDataObject)
+            Case Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn
+                Me.DoDimensionSourceRequest(CubeObjectsSourceEnum.AddToColumn, MyDataObject)
+        End Select
+    End Sub
+
+#End Region
+
 End Class
