@@ -237,7 +237,7 @@ Public Class RankAnalysisControl
     ''' Fills the background over the container's size, then draws captions, then member dots, so
     ''' the dots sit on top.
     ''' </summary>
-    Private Sub OnMePaint(ByVal MySender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub OnMePaint(ByVal MySender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles RankAnalysisContainerControl.Paint
         If Me.GradientMode <> LinearGradientMode.None Then
             Dim BackBound As New Rectangle(0, 0, Me.RankAnalysisContainerControl.Width, Me.RankAnalysisContainerControl.Height)
             Using BackBrush As Brush = New LinearGradientBrush(BackBound, Me.BackColor1, Me.BackColor2, CType(Me.GradientMode, Drawing2D.LinearGradientMode))
