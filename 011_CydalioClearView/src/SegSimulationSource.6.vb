@@ -3,34 +3,13 @@ Partial Public Class SegSimulationSource
 
     Public Sub DisableAll()
 
-        Me.Label4.Enabled = False
-        Me.Label7.Enabled = False
-        Me.Label8.Enabled = False
-        Me.rbBudgetBased.Enabled = False
+        ' The simulation panel's inputs (its input panel items) start disabled.
+        For Each MyItem As C1.Win.C1InputPanel.InputComponent In Me.C1InputPanel1.Items
+            MyItem.Enabled = False
+        Next
 
     End Sub
 
-    Private Sub cboSimulation_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        If Me.mvarFirstPass Then Return
 
-        If Me.cboSimulation.SelectedIndex >= 0 Then
-            Me.DisableAll()
-            ' The index is cast straight to the enum, so list order must match enum values; index
-            ' 2 applies value 2.
-            Me.Simulation = CType(Me.cboSimulation.SelectedIndex, Cydalio.Common.Analysis.SimulationeEnum)
-        End If
-
-    End Sub
-
-    Private Sub OnMembersValueChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
-        If Me.mvarFirstPass = True Then Return
-        Me.SourceChanged()
-    End Sub
-
-    Private Sub OnContributionValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
-        If Me.mvarFirstPass = False Then
-            Me.SourceChanged()
-        End If
-    End Sub
 End Class
