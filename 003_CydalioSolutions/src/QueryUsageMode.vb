@@ -22,4 +22,6 @@ Public Enum QueryUsageMode
     IndividualRankPeriodTrendOfIndividualPerformanceOfAttribute
     ''' <summary>A table that shows a query's result rows (its DataTable) rather than a cell set.</summary>
     Query = 10
+    ''' <summary>A table placed in a report (CVExcel wraps its cells when exporting one).</summary>
+    Report = 11
 End Enum

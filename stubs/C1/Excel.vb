@@ -239,6 +239,11 @@ Namespace C1.C1Excel
             container?.Add(Me)
         End Sub
 
+        ''' <summary>Screen pixels (96 per inch) to twips (1440 per inch), the unit of row heights and column widths.</summary>
+        Public Shared Function PixelsToTwips(pixels As Double) As Integer
+            Return CInt(pixels * 1440.0 / 96.0)
+        End Function
+
         ''' <summary>Empties the book back to one empty sheet.</summary>
         Public Sub Clear()
             Sheets.Clear()
