@@ -143,7 +143,7 @@ Partial Public Class DialogSelectSolutionObject
                         Case QueryTypeEnum.MdxQuery
                           Extension = " (MDX Query)"
 
-                        Case QueryTypeEnum.RankSector
+                        Case QueryTypeEnum.RankStabilityQuery
                           Extension = " (Rank Trend Analysis)"
 
                         Case QueryTypeEnum.MSSQLQuery

@@ -25,7 +25,7 @@ Public Class PowerTableCellExplorer
             ' Created on first read and added to the X-axis table page only once; later reads
             ' return the same instance.
             If (mvarRowAxisGrid is nothing) Then
-                mvarRowAxisGrid = SourceHelper.GetPivotTableSelectedCell
+                mvarRowAxisGrid = Cydalio.Win.OLAP.AdomdPivotTableSelectedCell.CreateInstance()
                 mvarRowAxisGrid.Dock = DockStyle.Fill
                 Me.PageAxisXTable.Controls.Add(mvarRowAxisGrid)
             End If
