@@ -112,13 +112,13 @@ Partial Public Class DockMultiReport
 
         OnRaiseCurrentEvent(CVDocumentEvents.ExecuteDocument, Nothing)
 
-        If Me.ReportSheet.SheetSources.Count > 0 Then
+        If Me.CVReportSheets.Count > 0 Then
 
             ' Sheet sources run one at a time. The next BeginInvoke is issued only after the
             ' previous one completes.
-            For Each SheetSource In Me.ReportSheet.SheetSources
+            For Each SheetSource In Me.CVReportSheets
 
-                SheetSource.RaiseCurrentEvent(CVDocumentEvents.ExecuteDocument)
+                SheetSource.CurrentEvent = CVDocumentEvents.ExecuteDocument
 
                 NewThread = Me.BeginInvoke(New CVExecuteSheet(AddressOf ExecuteObjects), SheetSource)
 
@@ -131,8 +131,8 @@ Partial Public Class DockMultiReport
 
             ' Sources are told ExecutedDocument only after every source has executed, not as
             ' each one finishes.
-            For Each DocumentSource In Me.ReportSheet.SheetSources
-                DocumentSource.RaiseCurrentEvent(CVDocumentEvents.ExecutedDocument)
+            For Each DocumentSource In Me.CVReportSheets
+                DocumentSource.CurrentEvent = CVDocumentEvents.ExecutedDocument
             Next
 
         End If
@@ -147,23 +147,23 @@ Partial Public Class DockMultiReport
         ' Any exception ends the loop and is not rethrown, so CloseDocument never throws.
         ' Panels after the failing one stay open.
         Try
-            If Me.ReportSheet.SheetSources.Count > 0 Then
-                For Each MySheetSource As SheetSource In Me.ReportSheet.SheetSources
-                    If MySheetSource.SmartPanels IsNot Nothing AndAlso MySheetSource.SmartPanels.Count > 0 Then
-                        For Each panelViewer As SmartPanelViewer In MySheetSource.SmartPanels
+            If Me.CVReportSheets.Count > 0 Then
+                For Each MySheetSource As SheetSource In Me.CVReportSheets
+                    If MySheetSource.MainPanel.SmartPanelGroups IsNot Nothing AndAlso MySheetSource.MainPanel.SmartPanelGroups.Count > 0 Then
+                        For Each panelViewer As SmartPanelViewer In MySheetSource.MainPanel.SmartPanelGroups
                             For Each mypanel As SmartPanel In panelViewer.SmartPanels
 
                                 Dim SearchQueryType As Type
 
                                 Dim ExecutedQuery As Boolean
-                                ExecutedQuery = mypanel.Queries.Count > 0
+                                ExecutedQuery = mypanel.Controls.Count > 0
                                 ' Only the first query of each panel is closed, and only when
                                 ' its runtime type implements IQuery.
                                 If ExecutedQuery Then
 
-                                    SearchQueryType = mypanel.Queries(0).GetType().GetInterface(GetType(IQuery).ToString())
+                                    SearchQueryType = mypanel.Controls(0).GetType().GetInterface(GetType(IQuery).ToString())
                                     If SearchQueryType IsNot Nothing AndAlso SearchQueryType.IsInterface Then
-                                        CType(mypanel.Queries(0), IQuery).Close()
+                                        CType(mypanel.Controls(0), IQuery).CancelQuery()
                                     End If
                                 End If
 
