@@ -37,17 +37,17 @@ Partial Public Class DockMultiReport
         For Each sheet As CVReportSheet In MyBase.TabMain.TabPages
 
 
-            If sheet.GetReportSheet().MainPanel Is Nothing OrElse sheet.GetReportSheet().MainPanel.Count <= 0 Then
+            If sheet.MainPanel.SmartPanelGroups Is Nothing OrElse sheet.MainPanel.SmartPanelGroups.Count <= 0 Then
             Else
 
 
-                For Each panel As SmartPanelViewer In sheet.GetReportSheet().MainPanel
+                For Each panel As SmartPanelViewer In sheet.MainPanel.SmartPanelGroups
 
-                    If panel Is Nothing OrElse panel.Count <= 0 Then
+                    If panel Is Nothing OrElse panel.SmartPanels.Count <= 0 Then
                     Else
 
 
-                        For Each spObj As SmartPanel In panel
+                        For Each spObj As SmartPanel In panel.SmartPanels
 
                             If spObj.Controls.Count <= 0 Then
                             Else
@@ -65,13 +65,13 @@ Partial Public Class DockMultiReport
                                     ' An exception skips this pivot's remaining members, while
                                     ' ones already added stay in the list.
                                     Try
-                                        If pivot Is Nothing OrElse pivot.Source Is Nothing OrElse pivot.Source.Query Is Nothing OrElse pivot.Source.Query.FilterMembers Is Nothing OrElse pivot.Source.Query.FilterMembers.Count <= 0 Then
+                                        If pivot Is Nothing OrElse pivot.ParserBuilder Is Nothing OrElse pivot.ParserBuilder.FilterParser Is Nothing OrElse pivot.ParserBuilder.FilterParser.ParserFilterMembers Is Nothing OrElse pivot.ParserBuilder.FilterParser.ParserFilterMembers.Count <= 0 Then
                                         Else
 
 
                                             ' Members are not de-duplicated, so a filter shared
                                             ' by two pivots appears twice.
-                                            For Each member As ParserFilterMember In pivot.Source.Query.FilterMembers
+                                            For Each member As ParserFilterMember In pivot.ParserBuilder.FilterParser.ParserFilterMembers
                                                 listFilters.Add(member)
                                             Next
 

@@ -210,7 +210,7 @@ Partial Public Class DockMultiReport
     Public Overrides Function AddSheet(ByVal MyReportSheet As ReportSheetType, Optional ByVal MyShow As Boolean = False) As CVReportSheet
         Dim NewSheet As New SheetSource(Me, MyReportSheet)
         NewSheet.Name = MyReportSheet.Text
-        NewSheet.Text = MyReportSheet.Caption
+        NewSheet.Text = MyReportSheet.Text
         TabMain.Controls.Add(NewSheet)
         NewSheet.InitialiseControls()
         If MyShow Then
