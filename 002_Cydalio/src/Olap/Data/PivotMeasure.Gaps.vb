@@ -5,11 +5,12 @@ Namespace Olap.Data
     ' that no file holds: here from the data the class already keeps.
     Partial Public Class PivotMeasure
 
-        ' The cube's measure this pivot measure stands for: its Name is the measure's unique name.
+        ' The cube's measure this pivot measure stands for: the one its Name names (the measure's
+        ' unique name, or its name or caption as the pivot table's result names it).
         Public ReadOnly Property Measure As Measure
             Get
                 If mvarCube Is Nothing Then Return Nothing
-                Return mvarCube.Measures(mvarName)
+                Return mvarCube.Measures.Cast(Of Measure)().FirstOrDefault(Function(MyMeasure) String.Equals(MyMeasure.UniqueName, mvarName, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(MyMeasure.Name, mvarName) OrElse String.Equals(MyMeasure.Caption, mvarName))
             End Get
         End Property
 
