@@ -139,7 +139,7 @@ Partial Public Class DockMultiReport
 
                                     ' The query's DataSource must be a Solutions.DataSource, or
                                     ' DirectCast throws.
-                                    SinglePanelSheetSource = DirectCast(DirectCast(aSmartPanel.Controls.Item(0), IQuery).DataSource, Solutions.DataSource)
+                                    SinglePanelSheetSource = DirectCast(DirectCast(aSmartPanel.Controls.Item(0), IQuery).QueryDataSource, Solutions.DataSource)
 
                                     ' The search stops at the first panel whose data location
                                     ' matches.

@@ -83,7 +83,7 @@ Partial Public Class DockMultiReport
 
                 ''Now this can contain parts of kind smartpanels
                 Dim mySheet As New Solutions.ReportSheetType(mySheetSource.Text, Me.ReportType)
-                mySheet.SheetName = mySheetSource.SheetName
+                mySheet.Text = mySheetSource.SheetName
                 mySheet.SheetCode = mySheetSource.SheetKey.ToString
 
                 ''Assign direction
@@ -127,7 +127,7 @@ Partial Public Class DockMultiReport
                                 End If
 
                                 If String.IsNullOrEmpty(myPanelIm.Text) Then
-                                    myPanelIm.Text = myPanelType.PanelTitle
+                                    myPanelIm.Text = myPanelType.Text
                                 End If
 
                                 myReportGroupType.ReportPanelTypes.Add(myPanelType)
@@ -138,7 +138,7 @@ Partial Public Class DockMultiReport
 
                             ' An untitled viewer takes the group title, so that group matching
                             ' later in this method sees a non-empty name.
-                            If String.IsNullOrEmpty(myPanel.Text) Then myPanel.Text = myReportGroupType.GroupTitle
+                            If String.IsNullOrEmpty(myPanel.Text) Then myPanel.Text = myReportGroupType.ID
 
                         End If
 

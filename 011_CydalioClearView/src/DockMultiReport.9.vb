@@ -70,8 +70,8 @@ Partial Public Class DockMultiReport
                                         Dim panelType As Cydalio.Solutions.ReportPanelType = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.WebBrowser, Nothing, panel.Name, Cydalio.Solutions.QueryUsageMode.ReportGroup)
                                         'Set the properties of panel and assign the query of grid to panel
                                         panelType.ValueChoice = panel.Layouts(0).ValueChoice
-                                        panelType.PanelName = panel.PanelName
-                                        panelType.Caption = panel.DisplayCaption
+                                        panelType.Text = panel.PanelName
+                                        panelType.Text = panel.DisplayCaption
                                         panelType.SortOrder = CInt(panel.ColumnOrder)
                                         If panel.Grids.Count > 0 Then
                                             ' The grid is matched against the interface by
@@ -86,7 +86,7 @@ Partial Public Class DockMultiReport
                                             End If
                                         End If
                                         If String.IsNullOrEmpty(panel.Name) Then
-                                            panel.Name = panelType.Name
+                                            panel.Name = panelType.Text
                                         End If
 
                                         newGroup.ReportPanelTypes.Add(panelType)
@@ -97,7 +97,7 @@ Partial Public Class DockMultiReport
                                     ' grouping so the name comparison after saving can find
                                     ' it.
                                     If String.IsNullOrEmpty(smartPanelGrouping.Name) Then
-                                        smartPanelGrouping.Name = newGroup.Name
+                                        smartPanelGrouping.Name = newGroup.ID
                                     End If
                                 End If
                             Next

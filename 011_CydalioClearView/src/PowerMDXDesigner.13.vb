@@ -117,10 +117,10 @@ Partial Public Class PowerMDXDesigner
 
             ' The panel type carries the cube, MDX and caption into the report that CreateReport
             ' builds.
-            myPanelType.Name = SingleFile.Name
+            myPanelType.Text = SingleFile.Name
             myPanelType.CubeName = Me.ParserBuilder.CubeName
             myPanelType.MDX = Me.ParserBuilder.MDX
-            myPanelType.Caption = Me.ParserBuilder.Caption
+            myPanelType.Text = Me.ParserBuilder.Caption
 
             ' Set Report
             CreateReport(SingleFile, _

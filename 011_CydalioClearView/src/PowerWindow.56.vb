@@ -111,7 +111,7 @@ Partial Public Class PowerWindow
                     MySheets.Add(MySheet)
                     ' The panel keeps its default caption when the action has no caption.
                     If Not String.IsNullOrEmpty(MyAction.Caption) Then
-                        MyPanel.Caption = MyAction.Caption
+                        MyPanel.Text = MyAction.Caption
                     End If
                     MyPanel.Query = MyAction
                     MyForm = Me
@@ -146,7 +146,7 @@ Partial Public Class PowerWindow
             MySheet1.ReportGroupTypes.Add(MyGroup1)
             MySheets1.Add(MySheet1)
             If Not String.IsNullOrEmpty(MyReport.Name) Then
-                MyPanel1.Caption = MyReport.Name
+                MyPanel1.Text = MyReport.Name
             End If
             MyPanel1.Query = MyReport
             MyForm = Me

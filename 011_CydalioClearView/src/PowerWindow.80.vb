@@ -102,8 +102,8 @@ Partial Public Class PowerWindow
                 ' A dialog is shown only when the error has a message.
                 If MyData IsNot Nothing Then
                     MyError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
-                    If Not String.IsNullOrEmpty(MyError.Message) Then
-                        MessageBox.Show(MyError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    If Not String.IsNullOrEmpty(MyError.Description) Then
+                        MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     End If
                 End If
                 ' MessageBox.Show is modal, so the progress indicator stays on until the user

@@ -127,9 +127,9 @@ Partial Public Class SheetSource
         End If
 
         mvarSmartPanel = CType(MySender, Win.Controls.SmartPanel)
-        fCheck = mvarSmartPanel.Headers.Count > 0
+        fCheck = mvarSmartPanel.CPHeaders.Count > 0
         If fCheck Then
-            mvarHeader = CType(mvarSmartPanel.Headers(0), Win.Controls.CPHeader)
+            mvarHeader = CType(mvarSmartPanel.CPHeaders(0), Win.Controls.CPHeader)
             fCheck = mvarHeader.Tag Is Nothing
             If fCheck Then
                 Exit Sub
@@ -141,7 +141,7 @@ Partial Public Class SheetSource
             fCheck = fErrorType = (mvarHeader.Tag.GetType Is GetType(Common.ErrorInfo.ApplicationError))
             If fCheck Then
                 mvarError = CType(mvarHeader.Tag, Common.ErrorInfo.ApplicationError)
-                MessageBox.Show(mvarError.Message, mvarError.Title)
+                MessageBox.Show(mvarError.Description, mvarError.Source)
             End If
 
             fCheck = mvarSmartPanel.Controls.Count = 0

@@ -155,11 +155,11 @@ Partial Public Class SheetSource
         HeaderControl.ButtonCount = 3
         ' The name is chosen before the panel joins the viewer, so the new panel never collides
         ' with itself.
-        HeaderControl.Caption = GetUniquePanelName()
+        HeaderControl.Text = GetUniquePanelName()
         ' The uniqueness check reads SmartPanel.Text, so it must match the header caption.
-        NewPanel.Text = HeaderControl.Caption
+        NewPanel.Text = HeaderControl.Text
         NewPanel.CloseButtonVisible = True
-        NewPanel.Headers.Add(HeaderControl)
+        NewPanel.CPHeaders.Add(HeaderControl)
 
         AddHandler NewPanel.DragDrop, AddressOf OnSmartPanelDragDrop
         AddHandler NewPanel.DragOver, AddressOf OnSmartPanelDragOver

@@ -65,7 +65,7 @@ Partial Public Class SheetSource
                         ' the panel itself is removed. This needs the owner document, because
                         ' the panels are looked up by their PanelID.
                         For Each g In MyP.PivotGraphs
-                            SP = mvarOwnerDocument.GetPanel(g.PanelID)
+                            SP = mvarOwnerDocument.GetPanelByID(g.PanelID)
                             If SP IsNot Nothing Then
                                 SP.Dispose()
                             End If
@@ -139,7 +139,7 @@ Partial Public Class SheetSource
             Exit Sub
         End If
 
-        sp = mvarOwnerDocument.GetPanel(MyPivotGraphQuery.PanelID)
+        sp = mvarOwnerDocument.GetPanelByID(MyPivotGraphQuery.PanelID)
 
         If sp Is Nothing Then
             Exit Sub

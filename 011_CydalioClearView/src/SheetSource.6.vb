@@ -113,19 +113,19 @@ Partial Public Class SheetSource
 
             Dim mvarConfirmed As Boolean = False
             For Each mvarViewer As SmartPanelViewer In Me.Connections.Panels
-                If mvarViewer.Items.Count > 0 Then
+                If mvarViewer.SmartPanels.Count > 0 Then
                     Dim mvarQueryType As Type
                     Dim mvarId As Solutions.IQuery
                     Dim mvarForm As System.Windows.Forms.Form
                     Dim mvarStatusBar As Type
-                    For Each mvarPanel As SmartPanel In mvarViewer.Items
+                    For Each mvarPanel As SmartPanel In mvarViewer.SmartPanels
                         If mvarPanel.Controls.Count > 0 Then
                             ' The lookup uses the interface's full name; a result means the
                             ' control implements IQuery.
                             mvarQueryType = mvarPanel.Controls(0).GetType.GetInterface(GetType(Solutions.IQuery).ToString)
                             If mvarQueryType IsNot Nothing AndAlso mvarQueryType.IsInterface Then
                                 mvarId = CType(mvarPanel.Controls(0), Solutions.IQuery)
-                                If mvarId.IsRunning Then
+                                If mvarId.IsExecuting Then
                                     ' The user is asked only once. After a Yes, every later
                                     ' running query is cancelled without another prompt.
                                     If Not mvarConfirmed Then

@@ -35,7 +35,7 @@ Partial Public Class SheetSource
         lDataSource = MyDataObject
 
         If Not IsNothing(lDataSource.Cube) Then
-            ConnectionType = lDataSource.Connection.Provider
+            ConnectionType = lDataSource.Cube.Provider
 
             Select Case ConnectionType
                 Case "MSSQL"
@@ -156,7 +156,7 @@ Partial Public Class SheetSource
     ''' </summary>
     Public Overrides Property Languages() As Constants.LanguageEnum
         Get
-            Return OwnerDocument.Language
+            Return OwnerDocument.Languages
         End Get
         Set(ByVal Language As Constants.LanguageEnum)
             Dim Ctrl As SmartPanel
@@ -171,7 +171,7 @@ Partial Public Class SheetSource
                                 lParentType = Ctrl.Controls(0).GetType.GetInterface(GetType(ILocalization).Name)
 
                                 If Not lParentType Is Nothing AndAlso lParentType.IsInterface Then
-                                    CType(Ctrl.Controls(0), ILocalization).Language = OwnerDocument.Language
+                                    CType(Ctrl.Controls(0), ILocalization).Languages = OwnerDocument.Languages
                                 End If
                             End If
                         Next

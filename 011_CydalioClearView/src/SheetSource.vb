@@ -283,12 +283,12 @@ Partial Public Class SheetSource
             ' The panel dropped onto becomes the current one, and the old one is unselected
             ' first so only one panel shows as selected.
             If mvarCurrentPanel IsNot Nothing Then
-                mvarCurrentPanel.Selected = False
+                mvarCurrentPanel.IsActive = False
                 mvarCurrentPanel = DirectCast(MySender, SmartPanel)
-                mvarCurrentPanel.Selected = True
+                mvarCurrentPanel.IsActive = True
             Else
                 mvarCurrentPanel = DirectCast(MySender, SmartPanel)
-                mvarCurrentPanel.Selected = True
+                mvarCurrentPanel.IsActive = True
             End If
 
             MySolutionFile = e.Data.GetData(mvarFormatString)

@@ -67,7 +67,7 @@ Partial Public Class SolutionSource
                         If DataSources Is Nothing = False Then
                             ' Remove, then add, so the collection keeps a single entry under this
                             ' key and it holds the edited object.
-                            DataSources.Remove(DataObject.Key)
+                            DataSources.Remove(DataObject.DataSourceID)
                             DataSources.Add(DataObject)
                             ' Tree nodes are found by upper-cased name. If no node matches, the
                             ' collection is updated but no solution is re-pointed.
@@ -89,7 +89,7 @@ Partial Public Class SolutionSource
 
                     If Success Then
                         If DataSources Is Nothing = False Then
-                            DataSources.Remove(DataObject.Key)
+                            DataSources.Remove(DataObject.DataSourceID)
                             DataSources.Add(DataObject)
                             SQLNode = CType(GetNode(DataObject.DisplayName.ToUpper), TreeNode)
                             If SQLNode IsNot Nothing Then

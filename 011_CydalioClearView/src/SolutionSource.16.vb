@@ -113,7 +113,7 @@ Partial Public Class SolutionSource
 
         ' A rank analysis needs a current cube with at least one measure, so this is checked
         ' before the designer opens.
-        Dim cubeList As Cydalio.Connectors.Olap.Cube = CType(dataSource.GetCurrentCube, Cydalio.Connectors.Olap.Cube)
+        Dim cubeList As Cydalio.Connectors.Olap.Cube = CType(dataSource.Cube, Cydalio.Connectors.Olap.Cube)
         If cubeList Is Nothing Then Return Nothing
         If cubeList.Measures Is Nothing Then Return Nothing
         If cubeList.Measures.Count <= 0 Then Return Nothing

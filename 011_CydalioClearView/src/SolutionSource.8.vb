@@ -138,7 +138,7 @@ Partial Public Class SolutionSource
 
                     objfrm.ShowDialog(Me)
 
-                    blnres = objfrm.Succeeded AndAlso Not objfrm.Connection Is Nothing
+                    blnres = objfrm.DialogOk AndAlso Not objfrm.DataSource Is Nothing
 
                     If blnres Then
 
@@ -166,7 +166,7 @@ Partial Public Class SolutionSource
 
                     objdlg.ShowDialog(Me)
 
-                    blnres = objdlg.Succeeded AndAlso Not objdlg.Connection Is Nothing
+                    blnres = objdlg.DialogOk AndAlso Not objdlg.DataSource Is Nothing
 
                     If blnres Then
 
@@ -213,7 +213,7 @@ Partial Public Class SolutionSource
 
                     objfrm.ShowDialog(Me)
 
-                    blnres = objfrm.Succeeded AndAlso Not objfrm.Connection Is Nothing
+                    blnres = objfrm.DialogOk AndAlso Not objfrm.DataSource Is Nothing
 
                     If blnres Then
 
@@ -241,7 +241,7 @@ Partial Public Class SolutionSource
 
                     objsrv.ShowDialog(Me)
 
-                    blnres = objsrv.Succeeded AndAlso Not objsrv.Connection Is Nothing
+                    blnres = objsrv.DialogOk AndAlso Not objsrv.DataSource Is Nothing
 
                     If blnres Then
 
