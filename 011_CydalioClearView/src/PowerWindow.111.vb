@@ -36,23 +36,23 @@ Partial Public Class PowerWindow
     Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
         SetPanelProgress("", True)
 
-        Me.DataPointLabel1.Text = ""
+        Me.SBPanelInfo.Text = ""
         Me.DocumentLabel.Text = "(" & "No Document" & ")"
-        Me.ServerLabel.Text = "(" & "No Server" & ")"
-        Me.DatabaseLabel.Text = "(" & "No Database" & ")"
-        Me.CubeLabel.Text = "(" & "No Cube" & ")"
+        Me.SBPanelServer.Text = "(" & "No Server" & ")"
+        Me.SBPanelDatabase.Text = "(" & "No Database" & ")"
+        Me.SBPanelCube.Text = "(" & "No Cube" & ")"
 
-        Me.ServerLabel.ToolTip = ""
-        Me.DatabaseLabel.ToolTip = ""
-        Me.CubeLabel.ToolTip = ""
+        Me.SBPanelServer.ToolTip = ""
+        Me.SBPanelDatabase.ToolTip = ""
+        Me.SBPanelCube.ToolTip = ""
 
         ' The image is assigned only while none is set, so an image set elsewhere is kept.
         If Me.DocumentLabel.SmallImage Is Nothing Then
             Me.DocumentLabel.SmallImage = Me.ImageList16.Images(23)
         End If
 
-        If Me.CubeLabel.SmallImage Is Nothing Then
-            Me.CubeLabel.SmallImage = Me.ImageList16.Images(34)
+        If Me.SBPanelCube.SmallImage Is Nothing Then
+            Me.SBPanelCube.SmallImage = Me.ImageList16.Images(34)
         End If
 
         Me.ServerCaptionLabel.Text = "Server" & ": "
@@ -103,16 +103,16 @@ Partial Public Class PowerWindow
 
                     ' Only cube is checked for Nothing, so cube.Server and cube.Database must
                     ' already be set.
-                    Me.ServerLabel.Text = cube.Server.Name
-                    Me.DatabaseLabel.Text = cube.Database.Name
-                    Me.CubeLabel.Text = cube.Name
-                    Me.CubeLabel.ToolTip = olapDoc.Description
+                    Me.SBPanelServer.Text = cube.Server.Name
+                    Me.SBPanelDatabase.Text = cube.Database.Name
+                    Me.SBPanelCube.Text = cube.Name
+                    Me.SBPanelCube.ToolTip = olapDoc.Description
 
                     Dim pvt As PivotData = CType(olapDoc.Data, PivotData)
 
-                    Me.DataPointLabel1.Text = "Segments" & ": " & pvt.SegmentCount.ToString & " ,"
-                    Me.DataPointLabel1.Text &= "Periods" & ": " & pvt.PeriodCount.ToString & " ,"
-                    Me.DataPointLabel1.Text &= "Data Points" & ": " & pvt.FactCount.ToString
+                    Me.SBPanelInfo.Text = "Segments" & ": " & pvt.SegmentCount.ToString & " ,"
+                    Me.SBPanelInfo.Text &= "Periods" & ": " & pvt.PeriodCount.ToString & " ,"
+                    Me.SBPanelInfo.Text &= "Data Points" & ": " & pvt.FactCount.ToString
 
                 ElseIf olapDoc.QueryUsageMode = QueryUsageMode.SQLQuery Then
 
@@ -124,17 +124,17 @@ Partial Public Class PowerWindow
                         Exit Sub
                     End If
 
-                    Me.ServerLabel.Text = olapDoc.Connection.ServerName
-                    Me.DatabaseLabel.Text = olapDoc.Connection.DatabaseName
-                    Me.CubeLabel.Text = olapDoc.Connection.TableName
+                    Me.SBPanelServer.Text = olapDoc.Connection.ServerName
+                    Me.SBPanelDatabase.Text = olapDoc.Connection.DatabaseName
+                    Me.SBPanelCube.Text = olapDoc.Connection.TableName
                     ' The tooltip is cleared because SQL query mode has no description to show.
-                    Me.CubeLabel.ToolTip = ""
+                    Me.SBPanelCube.ToolTip = ""
 
-                    Me.DataPointLabel1.Text = "Segments" & ": " & olapDoc.SQLQuery.Segments.Count.ToString & " ,"
-                    Me.DataPointLabel1.Text &= "Periods" & ": " & olapDoc.SQLQuery.Periods.Count.ToString & " ,"
+                    Me.SBPanelInfo.Text = "Segments" & ": " & olapDoc.SQLQuery.Segments.Count.ToString & " ,"
+                    Me.SBPanelInfo.Text &= "Periods" & ": " & olapDoc.SQLQuery.Periods.Count.ToString & " ,"
                     ' The data point count is computed as periods times segments, not counted from
                     ' results. For example, 4 periods and 12 segments give 48.
-                    Me.DataPointLabel1.Text &= "Data Points" & ": " & (olapDoc.SQLQuery.Periods.Count * olapDoc.SQLQuery.Segments.Count).ToString
+                    Me.SBPanelInfo.Text &= "Data Points" & ": " & (olapDoc.SQLQuery.Periods.Count * olapDoc.SQLQuery.Segments.Count).ToString
 
                 End If
 
@@ -146,15 +146,15 @@ Partial Public Class PowerWindow
                 ' database placeholders remain. The cube label keeps its placeholder for SQL
                 ' tables.
                 If olapDoc.DBServer IsNot Nothing Then
-                    Me.ServerLabel.Text = olapDoc.DBServer.Name
-                    Me.DatabaseLabel.Text = olapDoc.DBServer.Database.Name
+                    Me.SBPanelServer.Text = olapDoc.DBServer.Name
+                    Me.SBPanelDatabase.Text = olapDoc.DBServer.Database.Name
                 ElseIf olapDoc.Connection IsNot Nothing Then
-                    Me.ServerLabel.Text = olapDoc.Connection.ServerName
-                    Me.DatabaseLabel.Text = olapDoc.Connection.DatabaseName
+                    Me.SBPanelServer.Text = olapDoc.Connection.ServerName
+                    Me.SBPanelDatabase.Text = olapDoc.Connection.DatabaseName
                 End If
 
-                Me.DataPointLabel1.Text = "Segments" & ": " & olapDoc.Segments.Length.ToString & " ,"
-                Me.DataPointLabel1.Text &= "Periods" & ": " & olapDoc.Periods.Count.ToString & " ,"
+                Me.SBPanelInfo.Text = "Segments" & ": " & olapDoc.Segments.Length.ToString & " ,"
+                Me.SBPanelInfo.Text &= "Periods" & ": " & olapDoc.Periods.Count.ToString & " ,"
 
             Case TypeOf doc.Document Is DAXTable
 
@@ -165,12 +165,12 @@ Partial Public Class PowerWindow
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = cube.Server.Name
-                Me.DatabaseLabel.Text = cube.Database.Name
-                Me.CubeLabel.Text = cube.Name
+                Me.SBPanelServer.Text = cube.Server.Name
+                Me.SBPanelDatabase.Text = cube.Database.Name
+                Me.SBPanelCube.Text = cube.Name
 
-                Me.DataPointLabel1.Text = "Segments" & ": " & olapDoc.Segments.Length.ToString & " ,"
-                Me.DataPointLabel1.Text &= "Periods" & ": " & olapDoc.Periods.Count.ToString & " ,"
+                Me.SBPanelInfo.Text = "Segments" & ": " & olapDoc.Segments.Length.ToString & " ,"
+                Me.SBPanelInfo.Text &= "Periods" & ": " & olapDoc.Periods.Count.ToString & " ,"
 
             Case TypeOf doc.Document Is SegmentationControl
 
@@ -188,10 +188,10 @@ Partial Public Class PowerWindow
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = cube.Server.Name
-                Me.DatabaseLabel.Text = cube.Database.Name
-                Me.CubeLabel.Text = cube.Name
-                Me.CubeLabel.ToolTip = olapDoc.Description
+                Me.SBPanelServer.Text = cube.Server.Name
+                Me.SBPanelDatabase.Text = cube.Database.Name
+                Me.SBPanelCube.Text = cube.Name
+                Me.SBPanelCube.ToolTip = olapDoc.Description
 
             Case TypeOf doc.Document Is RankTrendTable
 
@@ -210,10 +210,10 @@ Partial Public Class PowerWindow
                     Exit Sub
                 End If
 
-                Me.ServerLabel.Text = cube.Server.Name
-                Me.DatabaseLabel.Text = cube.Database.Name
-                Me.CubeLabel.Text = cube.Name
-                Me.CubeLabel.ToolTip = olapDoc.Description
+                Me.SBPanelServer.Text = cube.Server.Name
+                Me.SBPanelDatabase.Text = cube.Database.Name
+                Me.SBPanelCube.Text = cube.Name
+                Me.SBPanelCube.ToolTip = olapDoc.Description
 
         End Select
 

@@ -127,7 +127,7 @@ Partial Public Class PowerWindow
   ''' </summary>
   Public ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList32
     Get
-      Return Me.PowerPanel.ImageList32
+      Return Me.Caller.ImageList32
     End Get
   End Property
 
@@ -137,7 +137,7 @@ Partial Public Class PowerWindow
 
   Public ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList16
     Get
-      Return Me.PowerPanel.ImageList16
+      Return Me.Caller.ImageList16
     End Get
   End Property
 
@@ -147,7 +147,7 @@ Partial Public Class PowerWindow
 
   Public ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList24
     Get
-      Return Me.PowerPanel.ImageList24
+      Return Me.Caller.ImageList24
     End Get
   End Property
 
@@ -177,7 +177,7 @@ Partial Public Class PowerWindow
     Dim ds As Cydalio.Solutions.DataSource = Nothing
     ' The dialog is disposed on leaving the Using block, so its chosen source is copied out
     ' first.
-    Using frm As New FormPivotChangeDataSource(CType(Me.PowerPanel, IPowerPanel), DirectCast(Me.FormDataSource.DataSource, Cydalio.Solutions.DataSource))
+    Using frm As New FormPivotChangeDataSource(CType(Me.Caller, IPowerPanel), DirectCast(Me.FormDataSource.DataSource, Cydalio.Solutions.DataSource))
       frm.ShowDialog(Me)
       ' A new source is taken only when the dialog reports a change; cancelling leaves ds as
       ' Nothing.
@@ -289,14 +289,14 @@ Partial Public Class PowerWindow
   ''' </summary>
   Public ReadOnly Property CubeObjectsExplorer() As CubeObjectsExplorer Implements IExplorers.CubeObjectsExplorer
     Get
-      If Me.InternalCubeObjectsExplorer Is Nothing Then
-        Me.InternalCubeObjectsExplorer = New CubeObjectsExplorer(CType(Me.PowerPanel, IPowerPanel))
-        Me.InternalCubeObjectsExplorer.Name = "Cube Objects"
-        Me.InternalCubeObjectsExplorer.Text = "Cube Objects"
-        Me.DockingTabExplorers.TabPages.Add(Me.InternalCubeObjectsExplorer)
-        Me.InternalCubeObjectsExplorer.Visible = False
+      If Me.mvarCubeObjectsExplorer Is Nothing Then
+        Me.mvarCubeObjectsExplorer = New CubeObjectsExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarCubeObjectsExplorer.Name = "Cube Objects"
+        Me.mvarCubeObjectsExplorer.Text = "Cube Objects"
+        Me.DockingTabRight.TabPages.Add(Me.mvarCubeObjectsExplorer)
+        Me.mvarCubeObjectsExplorer.Visible = False
       End If
-      Return Me.InternalCubeObjectsExplorer
+      Return Me.mvarCubeObjectsExplorer
     End Get
   End Property
 
@@ -306,16 +306,16 @@ Partial Public Class PowerWindow
 
   Public ReadOnly Property FilterExplorer() As FilterExplorer Implements IExplorers.FilterExplorer
     Get
-      If Me.InternalFilterExplorer Is Nothing Then
-        Me.InternalFilterExplorer = New FilterExplorer(CType(Me.PowerPanel, IPowerPanel))
-        Me.InternalFilterExplorer.Name = "Filters"
-        Me.InternalFilterExplorer.Text = "Filters"
-        Me.DockingTabExplorers.TabPages.Add(Me.InternalFilterExplorer)
+      If Me.mvarFilterExplorer Is Nothing Then
+        Me.mvarFilterExplorer = New FilterExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarFilterExplorer.Name = "Filters"
+        Me.mvarFilterExplorer.Text = "Filters"
+        Me.DockingTabRight.TabPages.Add(Me.mvarFilterExplorer)
         ' The viewer is bound only here, on first access.
-        Me.InternalFilterExplorer.Viewer = Me.FilterViewer
-        Me.InternalFilterExplorer.Visible = False
+        Me.mvarFilterExplorer.Viewer = Me.FilterViewer
+        Me.mvarFilterExplorer.Visible = False
       End If
-      Return Me.InternalFilterExplorer
+      Return Me.mvarFilterExplorer
     End Get
   End Property
 
@@ -325,16 +325,16 @@ Partial Public Class PowerWindow
 
   Public ReadOnly Property ConditionalExplorer() As ConditionalExplorer Implements IExplorers.ConditionalExplorer
     Get
-      If Me.InternalConditionalExplorer Is Nothing Then
-        Me.InternalConditionalExplorer = New ConditionalExplorer(CType(Me.PowerPanel, IPowerPanel))
-        Me.InternalConditionalExplorer.Name = "Conditional"
-        Me.InternalConditionalExplorer.Text = "Conditional"
-        Me.DockingTabExplorers.TabPages.Add(Me.InternalConditionalExplorer)
+      If Me.mvarConditionalExplorer Is Nothing Then
+        Me.mvarConditionalExplorer = New ConditionalExplorer(CType(Me.Caller, IPowerPanel))
+        Me.mvarConditionalExplorer.Name = "Conditional"
+        Me.mvarConditionalExplorer.Text = "Conditional"
+        Me.DockingTabRight.TabPages.Add(Me.mvarConditionalExplorer)
         ' The viewer is bound only here, on first access.
-        Me.InternalConditionalExplorer.Viewer = Me.ConditionalViewer
-        Me.InternalConditionalExplorer.Visible = False
+        Me.mvarConditionalExplorer.Viewer = Me.ConditionalViewer
+        Me.mvarConditionalExplorer.Visible = False
       End If
-      Return Me.InternalConditionalExplorer
+      Return Me.mvarConditionalExplorer
     End Get
   End Property
 

@@ -191,8 +191,8 @@ Partial Public Class PowerWindow
                             myDockMultiReport = New DockMultiReport(Me, myReportSheetTypes)
                             myDockMultiReport.Text = "New Report"
 
-                            DockingTabDocuments.Controls.Add(myDockMultiReport)
-                            DockingTabDocuments.SelectedTab = myDockMultiReport
+                            DockingTabFill.Controls.Add(myDockMultiReport)
+                            DockingTabFill.SelectedTab = myDockMultiReport
 
                             IsDocumentChanged = False
 
@@ -440,8 +440,8 @@ Partial Public Class PowerWindow
 
                 Dim mySourcePanel As Cydalio.Win.Controls.SmartPanel = Nothing
 
-                If DockingTabDocuments.TabPages.Count > 0 Then
-                    For Each myTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabDocuments.TabPages
+                If DockingTabFill.TabPages.Count > 0 Then
+                    For Each myTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                         ' Tab pages that do not implement IBaseDocument are skipped. The first
                         ' document holding a panel with the copied ID wins, and the loop stops
                         ' there.
@@ -517,8 +517,8 @@ Partial Public Class PowerWindow
 
                 Dim mySourcePanel As Cydalio.Win.Controls.SmartPanel = Nothing
 
-                If DockingTabDocuments.TabPages.Count > 0 Then
-                    For Each myTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabDocuments.TabPages
+                If DockingTabFill.TabPages.Count > 0 Then
+                    For Each myTabPage As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                         myInterfaceType = myTabPage.GetType().GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
 
                         If myInterfaceType IsNot Nothing AndAlso myInterfaceType.IsInterface Then

@@ -134,9 +134,9 @@ Partial Public Class PowerWindow
         ' selected.
         If Not Me.GraphStylesExplorer.Visible Then
             Me.GraphStylesExplorer.Visible = True
-            Me.DockingTabExplorers.SelectedTab = Me.GraphStylesExplorer
+            Me.DockingTabRight.SelectedTab = Me.GraphStylesExplorer
         Else
-            Me.DockingTabExplorers.SelectedTab = Me.GraphStylesExplorer
+            Me.DockingTabRight.SelectedTab = Me.GraphStylesExplorer
         End If
 
         ' Chart area, plot area and legend map to style tabs 0, 1 and 2. Any other sender

@@ -69,8 +69,8 @@ Partial Public Class PowerWindow
 				MySingleReport.Text = MySolutionFile.Name
 			End If
 
-			Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
-			Me.DocumentsDockingTab.SelectedTab = MySingleReport
+			Me.DockingTabFill.TabPages.Add(MySingleReport)
+			Me.DockingTabFill.SelectedTab = MySingleReport
 
 			IsDocumentChanged = False
 
@@ -93,8 +93,8 @@ Partial Public Class PowerWindow
 		MySingleReport = New DockMultiReport(Me, MyReportSheetTypes)
 		MySingleReport.Text = "New Report"
 
-		Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
-		Me.DocumentsDockingTab.SelectedTab = MySingleReport
+		Me.DockingTabFill.TabPages.Add(MySingleReport)
+		Me.DockingTabFill.SelectedTab = MySingleReport
 
 		IsDocumentChanged = False
 
@@ -126,8 +126,8 @@ Partial Public Class PowerWindow
 			MySingleReport.Text = "New Report"
 		End If
 
-		Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
-		Me.DocumentsDockingTab.SelectedTab = MySingleReport
+		Me.DockingTabFill.TabPages.Add(MySingleReport)
+		Me.DockingTabFill.SelectedTab = MySingleReport
 
 		IsDocumentChanged = False
 
@@ -195,11 +195,11 @@ Partial Public Class PowerWindow
 
 			' The repository name is preferred for the title, and the solution file name is used
 			' only when it is empty.
-			If Not String.IsNullOrEmpty(MyReport.Name) Then
-				If MyReport.Name.Length > 35 Then
-					MySingleReport.Text = MyReport.Name.Substring(0, System.Math.Min(35, MyReport.Name.Length)) & "..."
+			If Not String.IsNullOrEmpty(MyReport.ObjectName) Then
+				If MyReport.ObjectName.Length > 35 Then
+					MySingleReport.Text = MyReport.ObjectName.Substring(0, System.Math.Min(35, MyReport.ObjectName.Length)) & "..."
 				Else
-					MySingleReport.Text = MyReport.Name
+					MySingleReport.Text = MyReport.ObjectName
 				End If
 			Else
 				If MySolutionFile.Name.Length > 35 Then
@@ -209,8 +209,8 @@ Partial Public Class PowerWindow
 				End If
 			End If
 
-			Me.DocumentsDockingTab.TabPages.Add(MySingleReport)
-			Me.DocumentsDockingTab.SelectedTab = MySingleReport
+			Me.DockingTabFill.TabPages.Add(MySingleReport)
+			Me.DockingTabFill.SelectedTab = MySingleReport
 
 			IsDocumentChanged = False
 

@@ -191,7 +191,7 @@ Partial Public Class PowerWindow
                 If objPivotGraphSetting Is Nothing Then
                     ' When the query carries no setting, the chart falls back to the column graph
                     ' setting.
-                    objPivotGraphSetting = CType(Me.PowerPanel.GetGraphSetting(CurrentMemberGraphType.Column), PivotGraphSetting)
+                    objPivotGraphSetting = CType(Me.Caller.GetGraphSetting(CurrentMemberGraphType.Column), PivotGraphSetting)
                 End If
 
                 ' The image list and initialisation are applied before the graph joins the panel.
@@ -313,7 +313,7 @@ Partial Public Class PowerWindow
             Case PivotTableEvents.AfterCellNoteValue
                 If MyData Is Nothing Then Exit Sub
                 If MyData.GetType IsNot GetType(PivotCellNote) Then Exit Sub
-                objPowerPanel = CType(Me.PowerPanel, IPowerPanel)
+                objPowerPanel = CType(Me.Caller, IPowerPanel)
                 ' Using disposes the dialog. The note is written back only when the dialog is
                 ' accepted, so cancelling leaves it unchanged.
                 Using objDialogComments1 As New DialogComments(objPowerPanel)
@@ -330,7 +330,7 @@ Partial Public Class PowerWindow
             Case PivotTableEvents.AfterCellNoteEdit
                 If MyData Is Nothing Then Exit Sub
                 If MyData.GetType IsNot GetType(PivotCellNote) Then Exit Sub
-                objPowerPanel = CType(Me.PowerPanel, IPowerPanel)
+                objPowerPanel = CType(Me.Caller, IPowerPanel)
                 Using objDialogComments2 As New DialogComments(objPowerPanel)
                     objDialogComments2.Comments = CType(MyData, PivotCellNote).Note
                     objDialogComments2.ShowDialog(MySender)
