@@ -176,11 +176,11 @@ Partial Public Class SolutionSource
                     ' Same connection string, or the ID already exists on the target, uses the
                     ' two-argument Copy. Any other case also passes DeepLook.
                     If String.Equals(oDSC.Connection.ConnectionString, oCopyDS.DataSourceClient.Connection.ConnectionString) Then
-                        oDS = CType(oCloneDS.Copy(oDSC, vNewName), DataSource)
+                        oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
                     ElseIf oDSC.IsDataSourceIDExists(oCopyDS) Then
-                        oDS = CType(oCloneDS.Copy(oDSC, vNewName), DataSource)
+                        oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
                     Else
-                        oDS = CType(oCloneDS.Copy(oDSC, vNewName, oCopyDS.DeepLook), DataSource)
+                        oDS = CType(oCopyDS.Clone(oDSC, vNewName, oCopyDS.DeepLook), DataSource)
                     End If
 
                     If oDS IsNot Nothing Then

@@ -140,7 +140,7 @@ Partial Public Class SolutionSource
 
             Case MouseButtons.Right
                 ' Right mouse click
-                Me.SetPopupMenu(e.Node.Tag)
+                Me.PrepareContextMenu(e.Node.Tag)
                 pos = New Point(e.X, e.Y)
                 ' e.X and e.Y are client coordinates, so they are converted before showing the
                 ' menu.

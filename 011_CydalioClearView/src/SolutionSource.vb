@@ -34,7 +34,7 @@ Partial Public Class SolutionSource
         Me.BorderStyle = BorderStyle.None
         Me.Font = New Font("Trebuchet MS", 8, FontStyle.Regular, GraphicsUnit.Point)
 
-        Me.ShowLineage = False
+        Me.ShowLines = False
 
         Call SetupNodeEventHandlers()
 
@@ -65,7 +65,7 @@ Partial Public Class SolutionSource
         PopupMenu = New System.Windows.Forms.ContextMenuStrip()
         Me.PopupMenu.Font = New System.Drawing.Font("Trebuchet MS", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
 
-        Call Me.PopulateSolutions()
+        Call Me.InitialiseSolutions()
     End Sub
 
     ''' <summary>
@@ -76,7 +76,7 @@ Partial Public Class SolutionSource
 
         ' Any scheme not listed here leaves the current colours unchanged. Both Black schemes
         ' use a fixed mid-grey background.
-        Select Case ColorSchema(Me)
+        Select Case mvarCaller.ColorSchema
             Case ColorSchemaEnum.Office2007Blue
                 Me.BackColor = Office2007Blue_BackColor
                 Me.ForeColor = Blue_ForeColor
@@ -99,5 +99,66 @@ Partial Public Class SolutionSource
 
     End Sub
 
+    ''' <summary>
+    ''' Draw Selected Node in Grey
+    ''' </summary>
+    ''' <remarks></remarks>
+    Protected Overridable Sub PaintSelectedNode()
 
+        If Not mvarSelectedNode Is Nothing Then
+            Dim HasFocus As Boolean = Me.Focused
+            ' Without focus, the highlight matches the scheme colour. With focus, it turns
+            ' grey. Nothing is painted until mvarSelectedNode is set.
+            If Not HasFocus Then
+                mvarSelectedNode.BackColor = Constants.GetColorSchema(ColorSchema(Me))
+            Else
+                mvarSelectedNode.BackColor = Color.Gray
+            End If
+        End If
+
+    End Sub
+
+    Private Sub InitialiseSolutions()
+        Dim mySolution As Solution
+        Dim NewNode As TreeNode
+
+        ' Clearing first means a repeat call rebuilds the tree instead of adding duplicate
+        ' nodes.
+        Nodes.Clear()
+
+        If Not mvarSolutionClient.Solutions Is Nothing Then
+            Dim myEnum As System.Collections.Generic.List(Of Solution).Enumerator
+            ' The Nothing check covers only null. The cast throws InvalidCastException if
+            ' SolutionList is not a List(Of Solution).
+            myEnum = CType(mvarSolutionClient.Solutions, System.Collections.Generic.List(Of Solution)).GetEnumerator
+
+            ' Small lists open expanded. For example, 2 solutions are expanded and 3 stay
+            ' collapsed. An empty list adds no nodes.
+            Dim ExpandDefault As Boolean = (mvarSolutionClient.Solutions.Count <= 2)
+
+            Do While myEnum.MoveNext
+
+                mySolution = CType(myEnum.Current, Solution)
+
+                NewNode = Nodes.Add(mySolution.DisplayName)
+
+                Call SetupSolutionObjectHandler(mySolution, NewNode)
+
+                NewNode.ToolTipText = mySolution.DisplayLocation
+
+                If ExpandDefault Then
+                    NewNode.ExpandAll()
+                End If
+
+                NewNode.StateImageIndex = 23
+
+                If ExpandDefault Then
+                    NewNode.SelectedImageIndex = 23
+                End If
+
+            Loop
+
+        End If
+
+    End Sub
 End Class

@@ -1,0 +1,23 @@
+Partial Public Class SolutionSource
+
+    ''' <summary>
+    ''' Attaches the tree's node handlers (expand, label edit, drag, click and double-click), which
+    ''' the constructor sets up and nothing else attaches.
+    ''' </summary>
+    Private Sub SetupNodeEventHandlers()
+        AddHandler Me.BeforeExpand, AddressOf SolutionSource_BeforeExpand
+        AddHandler Me.AfterExpand, AddressOf SolutionSource_AfterExpand
+        AddHandler Me.BeforeLabelEdit, AddressOf SolutionSource_BeforeLabelEdit
+        AddHandler Me.AfterLabelEdit, AddressOf SolutionSource_AfterLabelEdit
+        AddHandler Me.ItemDrag, AddressOf SolutionSource_ItemDrag
+        AddHandler Me.NodeMouseClick, AddressOf SolutionSource_NodeMouseClick
+        AddHandler Me.NodeMouseDoubleClick, AddressOf SolutionSource_NodeMouseDoubleClick
+    End Sub
+
+    ''' <summary>
+    ''' The tree's node images: the caller's 16-pixel image list (the node image indexes point into it).
+    ''' </summary>
+    Private Sub SetupImageLists()
+        If mvarCaller IsNot Nothing Then Me.ImageList = mvarCaller.ImageList16
+    End Sub
+End Class
