@@ -40,7 +40,7 @@ Partial Public Class AdomdPivotTable
         If mvarIsDisplayAvailable Then Me.DisplayResults(MyCPAsynQuery.IsInternalQuery)
     End Sub
 
-    ''' <summary>Keeps the cell set; a query without one reports its error instead.</summary>
+    ''' <summary>Keeps the cell set and its measures; a query without one reports its error instead.</summary>
     Private Overloads Sub OnExecutionCompleted(ByVal MyCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet, ByVal MyLastError As Cydalio.Common.ErrorInfo.ApplicationError, ByVal MyIsInternalQuery As Boolean, ByVal MyRebuild As Boolean)
         mvarIsDisplayAvailable = False
         If MyCellSet Is Nothing Then
@@ -49,9 +49,38 @@ Partial Public Class AdomdPivotTable
         End If
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractingCellSet, Nothing)
         mvarCellSet = MyCellSet
+        Me.ExtractPivotMeasures()
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractedCellSet, Nothing)
         mvarIsDisplayAvailable = MyCellSet.Axes.Count > 0
         Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionCompleted, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' The pivot data's measures are those of the kept cell set: each measure member on an axis
+    ''' once (by its unique name, over the table's cube, with the cube measure's format), else the
+    ''' cube's default measure; the main window's measure menus and the grid's measure of a cell
+    ''' read them.
+    ''' </summary>
+    Private Sub ExtractPivotMeasures()
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
+        Dim MyMeasures As Cydalio.Olap.Data.PivotMeasures = mvarPivotData.PivotMeasures
+        MyMeasures.Clear()
+        For Each MyAxis As Microsoft.AnalysisServices.AdomdClient.Axis In mvarCellSet.Axes
+            For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In MyAxis.Positions
+                For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then Me.AddPivotMeasure(MyCube, MyMember.UniqueName, MyMember.Caption)
+                Next
+            Next
+        Next
+        If MyMeasures.Count = 0 AndAlso MyCube.DefaultMeasure IsNot Nothing Then Me.AddPivotMeasure(MyCube, MyCube.DefaultMeasure.UniqueName, MyCube.DefaultMeasure.Caption)
+    End Sub
+
+    Private Sub AddPivotMeasure(ByVal MyCube As Cydalio.Connectors.Olap.Cube, ByVal MyUniqueName As String, ByVal MyCaption As String)
+        If mvarPivotData.PivotMeasures.CheckingExistingItem(MyUniqueName) Then Exit Sub
+        Dim MyMeasure As New Cydalio.Olap.Data.PivotMeasure(MyCube) With {.Name = MyUniqueName, .Caption = MyCaption}
+        If MyMeasure.Measure IsNot Nothing Then MyMeasure.FormatString = MyMeasure.Measure.FormatString
+        mvarPivotData.PivotMeasures.Add(MyMeasure)
     End Sub
 
 #End Region
@@ -360,7 +389,7 @@ Partial Public Class AdomdPivotTable
             Dim MyFound As Boolean = False
             For MyAxis As Integer = 0 To Math.Min(mvarCellSet.Axes.Count, 2) - 1
                 For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In mvarCellSet.Axes(MyAxis).Positions(If(MyAxis = 0, MyColumn - mvarStartColumn, MyRow - mvarStartRow)).Members
-                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) AndAlso (String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name)) Then MyFound = True
+                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) AndAlso (String.Equals(MyMember.UniqueName, MyPivotMeasure.Name, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name)) Then MyFound = True
                 Next
             Next
             If MyFound Then Return MyPivotMeasure

@@ -28,7 +28,6 @@ Public Class CellTooltipTests
             MyBuilder.RowParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.Rows)
             MyTable.ExecuteQuery(MyBuilder)
             SamplePivotTable.WaitForQuery(MyTable)
-            If MyTable.PivotMeasures.Count = 0 Then MyTable.PivotMeasures.Add(New Cydalio.Olap.Data.PivotMeasure() With {.Name = "Sales Amount", .Caption = "Sales Amount"})
             MyForm.Show()
             Dim MyMouseMove As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Dim MoveTo As Action(Of Integer, Integer) = Sub(MyRow, MyCol)

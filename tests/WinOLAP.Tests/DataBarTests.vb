@@ -13,10 +13,9 @@ Public Class DataBarTests
     Public Sub TheGreatestValueFillsItsCellAndASmallerOneLess()
         Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyMeasure As New PivotMeasure() With {.Name = "Sales Amount", .DataType = Data.DbType.Double}
+            Dim MyMeasure As PivotMeasure = MyTable.PivotMeasures.Single()
             MyMeasure.PivotDataBar.Color = Color.Red
             MyMeasure.PivotDataBar.BorderColor = Color.Red
-            MyTable.PivotMeasures.Add(MyMeasure)
             MyTable.DoThisOperation(PivotTableOperations.DataBars_Set, MyMeasure)
             MyTable.Dock = DockStyle.Fill
             MyTable.Cols(1).Width = 200

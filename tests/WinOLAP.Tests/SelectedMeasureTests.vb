@@ -11,15 +11,9 @@ Public Class SelectedMeasureTests
     Public Sub ADataCellStandsForItsColumnsMeasure()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Quantity], [Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
             Dim MyTable As Cydalio.Win.OLAP.PivotTable = MySample.Table
-            For Each MyName As String In {"Quantity", "Sales Amount"}
-                Dim MyMeasure As New PivotMeasure()
-                MyMeasure.Name = MyName
-                MyTable.PivotMeasures.Add(MyMeasure)
-            Next
-
             MyTable.Row = 1 : MyTable.Col = 2
             Assert.True(MyTable.HasSelectedPivotMeasure)
-            Assert.Equal("Sales Amount", CType(MyTable.SelectedObject, PivotMeasure).Name)
+            Assert.Equal("Sales Amount", CType(MyTable.SelectedObject, PivotMeasure).Caption)
 
             MyTable.Row = 0
             Assert.False(MyTable.HasSelectedPivotMeasure)
