@@ -134,7 +134,7 @@ Partial Public Class SolutionSource
 
                 objsrc = mvarSelectedNode.Tag
 
-                Using objfrm As New DialogCubeConnection(objsrc, Me.Caller.ImageList16, Me.Font)
+                Using objfrm As New DialogCubeConnection(objsrc, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objfrm.ShowDialog(Me)
 
@@ -162,7 +162,7 @@ Partial Public Class SolutionSource
 
                 blnadd = False
 
-                Using objdlg As New DialogCubeConnection(objnew, Me.Caller.ImageList16, Me.Font)
+                Using objdlg As New DialogCubeConnection(objnew, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objdlg.ShowDialog(Me)
 
@@ -209,7 +209,7 @@ Partial Public Class SolutionSource
 
                 objsrc = mvarSelectedNode.Tag
 
-                Using objfrm As New Win.Connection.FormSQLConnection(objsrc, Me.Caller.ImageList16, Me.Font)
+                Using objfrm As New Win.Connection.FormSQLConnection(objsrc, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objfrm.ShowDialog(Me)
 
@@ -237,7 +237,7 @@ Partial Public Class SolutionSource
 
                 blnadd = False
 
-                Using objsrv As New Win.Connection.FormSQLConnection(objnew, Me.Caller.ImageList16, Me.Font)
+                Using objsrv As New Win.Connection.FormSQLConnection(objnew, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objsrv.ShowDialog(Me)
 

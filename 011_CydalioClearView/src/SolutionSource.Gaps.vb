@@ -20,4 +20,12 @@ Partial Public Class SolutionSource
     Private Sub SetupImageLists()
         If mvarCaller IsNot Nothing Then Me.ImageList = mvarCaller.ImageList16
     End Sub
+    ''' <summary>
+    ''' Fills an expanding node's children with its folders and files, as FindTreeNode fills a node
+    ''' it opens (AddFolders reads a solution's or a folder's sub-folders).
+    ''' </summary>
+    Private Sub LoadChildNodes(ByVal MyNode As TreeNode)
+        AddFolders(MyNode)
+        AddFiles(MyNode)
+    End Sub
 End Class

@@ -110,7 +110,7 @@ Partial Public Class SolutionSource
             ' Without focus, the highlight matches the scheme colour. With focus, it turns
             ' grey. Nothing is painted until mvarSelectedNode is set.
             If Not HasFocus Then
-                mvarSelectedNode.BackColor = Constants.GetColorSchema(ColorSchema(Me))
+                mvarSelectedNode.BackColor = Cydalio.Common.Constants.SkinColorConstants.Item_Selected_NoFocus_BackColor(mvarCaller.ColorSchema)
             Else
                 mvarSelectedNode.BackColor = Color.Gray
             End If
