@@ -165,7 +165,7 @@ Partial Public Class RepositorySource
                 AddReportGroupsAndReports(Me.SelectedNode)
 
             Case Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup)
-                CType(Me.SelectedNode.Tag, ReportGroup).RefreshGroupAdministration()
+                CType(Me.SelectedNode.Tag, ReportGroup).Refresh()
                 AddReportGroupsAndReports(Me.SelectedNode)
 
         End Select
