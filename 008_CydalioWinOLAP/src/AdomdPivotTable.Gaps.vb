@@ -40,7 +40,7 @@ Partial Public Class AdomdPivotTable
         If mvarIsDisplayAvailable Then Me.DisplayResults(MyCPAsynQuery.IsInternalQuery)
     End Sub
 
-    ''' <summary>Keeps the cell set and its measures; a query without one reports its error instead.</summary>
+    ''' <summary>Keeps the cell set, its measures and axes; a query without one reports its error instead.</summary>
     Private Overloads Sub OnExecutionCompleted(ByVal MyCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet, ByVal MyLastError As Cydalio.Common.ErrorInfo.ApplicationError, ByVal MyIsInternalQuery As Boolean, ByVal MyRebuild As Boolean)
         mvarIsDisplayAvailable = False
         If MyCellSet Is Nothing Then
@@ -50,6 +50,7 @@ Partial Public Class AdomdPivotTable
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractingCellSet, Nothing)
         mvarCellSet = MyCellSet
         Me.ExtractPivotMeasures()
+        Me.ExtractPivotAxes()
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractedCellSet, Nothing)
         mvarIsDisplayAvailable = MyCellSet.Axes.Count > 0
         Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionCompleted, Nothing)
@@ -81,6 +82,27 @@ Partial Public Class AdomdPivotTable
         Dim MyMeasure As New Cydalio.Olap.Data.PivotMeasure(MyCube) With {.Name = MyUniqueName, .Caption = MyCaption}
         If MyMeasure.Measure IsNot Nothing Then MyMeasure.FormatString = MyMeasure.Measure.FormatString
         mvarPivotData.PivotMeasures.Add(MyMeasure)
+    End Sub
+
+    ''' <summary>
+    ''' The pivot data's axes hold the hierarchies of the kept cell set: each cube hierarchy of an
+    ''' axis's members once, on the axis of that index (the main window's cascade reads them through
+    ''' PrepareHierarchies, the header counts through FixedRowCount/FixedColCount).
+    ''' </summary>
+    Private Sub ExtractPivotAxes()
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
+        For MyIndex As Integer = 0 To mvarCellSet.Axes.Count - 1
+            If mvarPivotData.PivotAxes.Count <= MyIndex Then mvarPivotData.PivotAxes.Add(String.Empty)
+            Dim MyHierarchies As Cydalio.Olap.Data.PivotHierarchies = mvarPivotData.PivotAxes(MyIndex).PivotHierarchies
+            MyHierarchies.Clear()
+            For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(MyIndex).Positions
+                For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                    Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(MyCube, MyMember)
+                    If MyHierarchy IsNot Nothing AndAlso MyHierarchies(MyHierarchy.UniqueName) Is Nothing Then MyHierarchies.Add(New Cydalio.Olap.Data.PivotHierarchy(MyHierarchy, CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)))
+                Next
+            Next
+        Next
     End Sub
 
 #End Region

@@ -1,0 +1,28 @@
+Imports Cydalio.Connectors.Olap
+Imports Cydalio.Win.OLAP
+Imports Xunit
+
+''' <summary>
+''' The main window's cascade asks the sending table for the hierarchies of the picked member's
+''' axis (PrepareHierarchies), read from the axes of the result the table shows over the sample
+''' cube: the rows' hierarchy for a row member, none for a hierarchy the table does not show.
+''' </summary>
+Public Class CascadeHierarchiesTests
+
+    <Fact>
+    Public Sub APickedMemberGivesTheHierarchiesOfItsAxis()
+        Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+
+            Dim MyHierarchies As New DBHierarchies
+            MyTable.PrepareHierarchies(MyHierarchies, MyCube.MemberFromUniqueName("[Date].[Calendar].[Year].&[2023]"))
+            Assert.Equal({"[Date].[Calendar]"}, MyHierarchies.Cast(Of Hierarchy)().Select(Function(h) h.UniqueName).ToArray())
+
+            Dim MyOthers As New DBHierarchies
+            MyTable.PrepareHierarchies(MyOthers, MyCube.MemberFromUniqueName("[Store].[Geography].[Country].&[France]"))
+            Assert.Empty(MyOthers)
+        End Using
+    End Sub
+
+End Class
