@@ -86,8 +86,9 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The pivot data's axes hold the hierarchies of the kept cell set: each cube hierarchy of an
-    ''' axis's members once, on the axis of that index (the main window's cascade reads them through
-    ''' PrepareHierarchies, the header counts through FixedRowCount/FixedColCount).
+    ''' axis's members once, on the axis of that index, the axis showing measures marked so (the
+    ''' main window's cascade reads them through PrepareHierarchies, the header counts through
+    ''' FixedRowCount/FixedColCount, the measures' axis through MeasureAxis).
     ''' </summary>
     Private Sub ExtractPivotAxes()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
@@ -96,8 +97,10 @@ Partial Public Class AdomdPivotTable
             If mvarPivotData.PivotAxes.Count <= MyIndex Then mvarPivotData.PivotAxes.Add(String.Empty)
             Dim MyHierarchies As Cydalio.Olap.Data.PivotHierarchies = mvarPivotData.PivotAxes(MyIndex).PivotHierarchies
             MyHierarchies.Clear()
+            mvarPivotData.PivotAxes(MyIndex).IsMeasuresDefined = False
             For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(MyIndex).Positions
                 For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then mvarPivotData.PivotAxes(MyIndex).IsMeasuresDefined = True
                     Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(MyCube, MyMember)
                     If MyHierarchy IsNot Nothing AndAlso MyHierarchies(MyHierarchy.UniqueName) Is Nothing Then MyHierarchies.Add(New Cydalio.Olap.Data.PivotHierarchy(MyHierarchy, CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)))
                 Next

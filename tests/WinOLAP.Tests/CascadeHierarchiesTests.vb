@@ -22,6 +22,8 @@ Public Class CascadeHierarchiesTests
             Dim MyOthers As New DBHierarchies
             MyTable.PrepareHierarchies(MyOthers, MyCube.MemberFromUniqueName("[Store].[Geography].[Country].&[France]"))
             Assert.Empty(MyOthers)
+            ' The measures' axis (which graphs and insert totals go by) is the one showing them.
+            Assert.Equal(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, MyTable.MeasureAxis)
         End Using
     End Sub
 
