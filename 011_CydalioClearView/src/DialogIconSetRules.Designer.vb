@@ -194,7 +194,7 @@ Partial Class DialogIconSetRules
     'Rule5
     '
     Me.Rule5.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-    Me.Rule5.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
+    Me.Rule5.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule5
     Me.Rule5.Location = New System.Drawing.Point(0, 384)
     Me.Rule5.Name = "Rule5"
     Me.Rule5.Size = New System.Drawing.Size(450, 30)
@@ -203,7 +203,7 @@ Partial Class DialogIconSetRules
     'Rule4
     '
     Me.Rule4.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-    Me.Rule4.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
+    Me.Rule4.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule4
     Me.Rule4.Location = New System.Drawing.Point(0, 344)
     Me.Rule4.Name = "Rule4"
     Me.Rule4.Size = New System.Drawing.Size(450, 30)
@@ -212,7 +212,7 @@ Partial Class DialogIconSetRules
     'Rule3
     '
     Me.Rule3.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-    Me.Rule3.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
+    Me.Rule3.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule3
     Me.Rule3.Location = New System.Drawing.Point(0, 304)
     Me.Rule3.Name = "Rule3"
     Me.Rule3.Size = New System.Drawing.Size(450, 30)
@@ -221,7 +221,7 @@ Partial Class DialogIconSetRules
     'Rule2
     '
     Me.Rule2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-    Me.Rule2.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
+    Me.Rule2.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule2
     Me.Rule2.Location = New System.Drawing.Point(0, 264)
     Me.Rule2.Name = "Rule2"
     Me.Rule2.Size = New System.Drawing.Size(450, 30)
@@ -230,7 +230,7 @@ Partial Class DialogIconSetRules
     'Rule1
     '
     Me.Rule1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-    Me.Rule1.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
+    Me.Rule1.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule1
     Me.Rule1.Location = New System.Drawing.Point(0, 224)
     Me.Rule1.Name = "Rule1"
     Me.Rule1.Size = New System.Drawing.Size(450, 30)

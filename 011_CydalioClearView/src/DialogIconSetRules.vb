@@ -17,7 +17,7 @@ Partial Public Class DialogIconSetRules
     mvarCaller = MyCaller
     ' Rating is the default, matching the designer's checked radio button. It is replaced only
     ' when the measure already has icon formatting.
-    mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Rating
+    mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Ratings5
     mvarPivotTable = MyPivotTable
     mvarPivotMeasure = MyPivotMeasure
 
@@ -78,13 +78,13 @@ Partial Public Class DialogIconSetRules
 
       Select Case mvarIconSetsEnum
 
-        Case Cydalio.Olap.Data.IconSetsEnum.Rating
+        Case Cydalio.Olap.Data.IconSetsEnum.Ratings5
           Me.rbStylesRating.Checked = True
 
-        Case Cydalio.Olap.Data.IconSetsEnum.Arrow
+        Case Cydalio.Olap.Data.IconSetsEnum.Arrows5
           Me.rbStylesArrow.Checked = True
 
-        Case Cydalio.Olap.Data.IconSetsEnum.Boxes
+        Case Cydalio.Olap.Data.IconSetsEnum.Boxes5
           Me.rbStylesBoxes.Checked = True
 
       End Select
@@ -93,11 +93,11 @@ Partial Public Class DialogIconSetRules
 
     ' Each row gets a fixed comparison operator here, overriding the designer values, and this
     ' happens before Initialise is called on each row.
-    Rule1.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThanOrEqualTo
-    Rule2.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.LessThan
-    Rule3.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.GreaterThanOrEqualTo
-    Rule4.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.GreaterThan
-    Rule5.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.EqualTo
+    Rule1.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule1
+    Rule2.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule2
+    Rule3.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule3
+    Rule4.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule4
+    Rule5.IconSetsRule = Cydalio.Olap.Data.IconSetsRuleEnum.Rule5
 
     Rule1.Initialise(Me)
     Rule2.Initialise(Me)
@@ -127,21 +127,21 @@ Partial Public Class DialogIconSetRules
     ' uses 166 to 170. Any other enum value leaves the current images in place.
     Select Case mvarIconSetsEnum
 
-      Case Cydalio.Olap.Data.IconSetsEnum.Arrow
+      Case Cydalio.Olap.Data.IconSetsEnum.Arrows5
         Me.Image1.Image = Me.Caller.ImageList16.Images(161)
         Me.Image2.Image = Me.Caller.ImageList16.Images(162)
         Me.Image3.Image = Me.Caller.ImageList16.Images(163)
         Me.Image4.Image = Me.Caller.ImageList16.Images(164)
         Me.Image5.Image = Me.Caller.ImageList16.Images(165)
 
-      Case Cydalio.Olap.Data.IconSetsEnum.Boxes
+      Case Cydalio.Olap.Data.IconSetsEnum.Boxes5
         Me.Image1.Image = Me.Caller.ImageList16.Images(166)
         Me.Image2.Image = Me.Caller.ImageList16.Images(167)
         Me.Image3.Image = Me.Caller.ImageList16.Images(168)
         Me.Image4.Image = Me.Caller.ImageList16.Images(169)
         Me.Image5.Image = Me.Caller.ImageList16.Images(170)
 
-      Case Cydalio.Olap.Data.IconSetsEnum.Rating
+      Case Cydalio.Olap.Data.IconSetsEnum.Ratings5
         Me.Image1.Image = Me.Caller.ImageList16.Images(171)
         Me.Image2.Image = Me.Caller.ImageList16.Images(172)
         Me.Image3.Image = Me.Caller.ImageList16.Images(173)
@@ -264,15 +264,15 @@ Partial Public Class DialogIconSetRules
 
       Case (MySender Is rbStylesArrow)
 
-        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Arrow
+        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Arrows5
 
       Case (MySender Is rbStylesBoxes)
 
-        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Boxes
+        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Boxes5
 
       Case (MySender Is rbStylesRating)
 
-        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Rating
+        mvarIconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Ratings5
 
     End Select
 

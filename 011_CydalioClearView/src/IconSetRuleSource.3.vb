@@ -81,13 +81,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             ' btnType changes only for Percent or Value. Any other Type leaves
@@ -107,13 +107,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -130,13 +130,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -153,13 +153,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -176,13 +176,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
@@ -204,13 +204,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Type = IconSetsRuleTypeEnum.Percent Then
@@ -227,13 +227,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -250,13 +250,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -273,13 +273,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -296,13 +296,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
@@ -325,13 +325,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(0).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(0).Type = IconSetsRuleTypeEnum.Percent Then
@@ -348,13 +348,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(1).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(1).Type = IconSetsRuleTypeEnum.Percent Then
@@ -371,13 +371,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(2).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(2).Type = IconSetsRuleTypeEnum.Percent Then
@@ -394,13 +394,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(3).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(3).Type = IconSetsRuleTypeEnum.Percent Then
@@ -417,13 +417,13 @@ Partial Public Class IconSetRuleSource
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThan Then
                                 btnOperator1.Image = mnuGreaterThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.GreaterThanorEqual Then
                                 btnOperator1.Image = mnuGreaterThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThan Then
                                 btnOperator2.Image = mnuLessThan.Image
                             End If
-                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanEqualTo Then
+                            If iconSet.Rules(4).Operator1 = IconSetsRuleOperatorEnum.LessThanorEqual Then
                                 btnOperator2.Image = mnuLessThanEqualTo.Image
                             End If
                             If iconSet.Rules(4).Type = IconSetsRuleTypeEnum.Percent Then
