@@ -1,9 +1,9 @@
+' Left out (README): the rotation sliders' handler of another design: it sets 3-D rotation on the 2D PivotGraph (Settings.Chart3D, Chart3D), which holds neither; its wiring in InitializeComponent is dropped.
+
 Imports Cydalio.Win.OLAP
 Imports C1.Win.C1Chart
 
 Partial Public Class PowerPanels
-
-' Left out (README): the rotation sliders' handler of another design: it sets 3-D rotation on the 2D PivotGraph (Settings.Chart3D, Chart3D), which holds neither; its wiring in InitializeComponent is dropped.
 
     ''' <summary>
     ''' Applies a rotation slider to the graph settings and the 3-D chart. Unlike the fill and

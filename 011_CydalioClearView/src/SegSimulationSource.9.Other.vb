@@ -1,3 +1,5 @@
+' Left out (README): the apply button's handler of another simulation panel (Segmentation.Operation, Simuation), attached by nothing; moved line for line from SegSimulationSource.9.vb.
+
 Imports Cydalio.Common
 Imports Cydalio.Common.Utility
 Imports Cydalio.Common.Data
@@ -5,8 +7,6 @@ Imports Cydalio.Common.Analysis
 Imports Cydalio.Olap.Data
 
 Partial Public Class SegSimulationSource
-
-' Left out (README): the apply button's handler of another simulation panel (Segmentation.Operation, Simuation), attached by nothing; moved line for line from SegSimulationSource.9.vb.
 
     ''' <summary>
     ''' Stores the chosen simulation and split on the current segmentation, then asks the host form
