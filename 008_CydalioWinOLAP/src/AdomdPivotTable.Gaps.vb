@@ -88,7 +88,8 @@ Partial Public Class AdomdPivotTable
     ''' The pivot data's axes hold the hierarchies of the kept cell set: each cube hierarchy of an
     ''' axis's members once, on the axis of that index, the axis showing measures marked so (the
     ''' main window's cascade reads them through PrepareHierarchies, the header counts through
-    ''' FixedRowCount/FixedColCount, the measures' axis through MeasureAxis).
+    ''' FixedRowCount/FixedColCount, the measures' axis through MeasureAxis), and its size (the
+    ''' main window's status bar reads RowCount, ColumnCount and CellCount).
     ''' </summary>
     Private Sub ExtractPivotAxes()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
@@ -106,6 +107,11 @@ Partial Public Class AdomdPivotTable
                 Next
             Next
         Next
+        ' The result's size: data columns and rows (one row for a one-axis result), header rows and columns.
+        mvarPivotData.ColumnCount = If(mvarCellSet.Axes.Count > 0, mvarCellSet.Axes(0).Positions.Count, 0)
+        mvarPivotData.RowCount = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Axes(1).Positions.Count, Math.Min(mvarCellSet.Axes.Count, 1))
+        mvarPivotData.FixedRowCount = If(mvarCellSet.Axes.Count > 0, mvarPivotData.PivotAxes(0).PivotHierarchies.Count, 0)
+        mvarPivotData.FixedColumnCount = If(mvarCellSet.Axes.Count > 1, mvarPivotData.PivotAxes(1).PivotHierarchies.Count, 0)
     End Sub
 
 #End Region

@@ -24,6 +24,8 @@ Public Class CascadeHierarchiesTests
             Assert.Empty(MyOthers)
             ' The measures' axis (which graphs and insert totals go by) is the one showing them.
             Assert.Equal(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, MyTable.MeasureAxis)
+            ' The size the main window's status bar shows.
+            Assert.Equal({2, 1, 2}, {MyTable.PivotData.RowCount, MyTable.PivotData.ColumnCount, MyTable.PivotData.CellCount})
         End Using
     End Sub
 
