@@ -58,30 +58,32 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The pivot data's measures are those of the kept cell set: each measure member on an axis
-    ''' once (by its unique name, over the table's cube, with the cube measure's format), else the
-    ''' cube's default measure; the main window's measure menus and the grid's measure of a cell
-    ''' read them.
+    ''' (else the cube's default measure) keeps its pivot measure, found by unique name, name or
+    ''' caption, with the settings given to it (data bar, distribution, format); a missing one is
+    ''' made over the table's cube with the cube measure's format, and one the result no longer
+    ''' shows is dropped. The main window's measure menus and the grid's measure of a cell read them.
     ''' </summary>
     Private Sub ExtractPivotMeasures()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
         If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
         Dim MyMeasures As Cydalio.Olap.Data.PivotMeasures = mvarPivotData.PivotMeasures
-        MyMeasures.Clear()
+        Dim MyShown As New List(Of String())
         For Each MyAxis As Microsoft.AnalysisServices.AdomdClient.Axis In mvarCellSet.Axes
             For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In MyAxis.Positions
                 For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
-                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then Me.AddPivotMeasure(MyCube, MyMember.UniqueName, MyMember.Caption)
+                    If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) AndAlso Not MyShown.Exists(Function(S) S(0) = MyMember.UniqueName) Then MyShown.Add({MyMember.UniqueName, MyMember.Name, MyMember.Caption})
                 Next
             Next
         Next
-        If MyMeasures.Count = 0 AndAlso MyCube.DefaultMeasure IsNot Nothing Then Me.AddPivotMeasure(MyCube, MyCube.DefaultMeasure.UniqueName, MyCube.DefaultMeasure.Caption)
-    End Sub
-
-    Private Sub AddPivotMeasure(ByVal MyCube As Cydalio.Connectors.Olap.Cube, ByVal MyUniqueName As String, ByVal MyCaption As String)
-        If mvarPivotData.PivotMeasures.CheckingExistingItem(MyUniqueName) Then Exit Sub
-        Dim MyMeasure As New Cydalio.Olap.Data.PivotMeasure(MyCube) With {.Name = MyUniqueName, .Caption = MyCaption}
-        If MyMeasure.Measure IsNot Nothing Then MyMeasure.FormatString = MyMeasure.Measure.FormatString
-        mvarPivotData.PivotMeasures.Add(MyMeasure)
+        If MyShown.Count = 0 AndAlso MyCube.DefaultMeasure IsNot Nothing Then MyShown.Add({MyCube.DefaultMeasure.UniqueName, MyCube.DefaultMeasure.Name, MyCube.DefaultMeasure.Caption})
+        Dim IsShown As Func(Of String(), Cydalio.Olap.Data.PivotMeasure, Boolean) = Function(S, M) String.Equals(M.Name, S(0), StringComparison.OrdinalIgnoreCase) OrElse M.Name = S(1) OrElse M.Name = S(2)
+        MyMeasures.RemoveAll(Function(M) Not MyShown.Exists(Function(S) IsShown(S, M)))
+        For Each MyMeasure As String() In MyShown
+            If MyMeasures.Exists(Function(M) IsShown(MyMeasure, M)) Then Continue For
+            Dim MyPivotMeasure As New Cydalio.Olap.Data.PivotMeasure(MyCube) With {.Name = MyMeasure(0), .Caption = MyMeasure(2)}
+            If MyPivotMeasure.Measure IsNot Nothing Then MyPivotMeasure.FormatString = MyPivotMeasure.Measure.FormatString
+            MyMeasures.Add(MyPivotMeasure)
+        Next
     End Sub
 
     ''' <summary>

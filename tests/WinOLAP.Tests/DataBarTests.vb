@@ -34,6 +34,12 @@ Public Class DataBarTests
                 Assert.False(IsRed(MySmaller, 180))
                 Assert.False(IsRed(0, 4))
             End Using
+
+            ' The measure keeps its data bar when the table runs again.
+            MyTable.ExecuteQuery()
+            SamplePivotTable.WaitForQuery(MyTable)
+            Assert.Same(MyMeasure, MyTable.PivotMeasures.Single())
+            Assert.Equal(IconSetAppliesEnum.ISA_Set, MyTable.PivotMeasures.Single().PivotDataBar.Type)
         End Using
     End Sub
 
