@@ -1,3 +1,4 @@
+' Left out (README): written for another document model (SheetController, TabMain pages as SheetSource, SaveMultiReport, PanelGrouper...: names no part holds); the plain version of the member is in DockMultiReport.Gaps.vb.
 Imports C1.C1Excel
 Imports System.IO
 Imports Cydalio.Common.Utility

@@ -15,46 +15,6 @@ Partial Public Class DockMultiReport
 
     End Sub
 
-    Public Overrides Sub RefreshAll()
-        Dim res As IAsyncResult
-        Dim ReportSheet As SheetSource
-        Dim aReportSheet As SheetSource
-        Dim NoError As Boolean
-
-        OnRaiseCurrentEvent(CVDocumentEvents.LoadingRequested, Nothing)
-
-        ' With no sheets, no sheet macros run, but both document events are still raised.
-        NoError = CVReportSheets.Count > 0
-
-        If NoError = True Then
-
-            For Each ReportSheet In CVReportSheets
-
-                ReportSheet.ExecuteMacro(CVDocumentEvents.LoadingRequested)
-
-                ' BeginInvoke queues the refresh on this control's UI thread, so each sheet
-                ' refreshes there and not on a pool thread.
-                res = BeginInvoke(New CVExecuteSheet(AddressOf RefreshObjects), ReportSheet)
-
-                ' DoEvents lets the queued call run when this code is itself on the UI thread. The
-                ' wait has no timeout, so each sheet finishes before the next one starts.
-                While Not res.IsCompleted
-                    Application.DoEvents()
-                    res.AsyncWaitHandle.WaitOne(-1, False)
-                End While
-
-            Next
-
-            ' LoadingDone macros run in a second pass, after every sheet has refreshed, not right
-            ' after each sheet.
-            For Each aReportSheet In CVReportSheets
-
-                aReportSheet.ExecuteMacro(CVDocumentEvents.LoadingDone)
-            Next
-        End If
-
-        OnRaiseCurrentEvent(CVDocumentEvents.LoadingDone, Nothing)
-    End Sub
     Public Overrides Sub Print()
     End Sub
     Public Overrides Sub PrintDocument()
@@ -79,9 +39,9 @@ Partial Public Class DockMultiReport
 
         For Each Sheet In CVReportSheets
 
-            If Sheet.ThreadFor.Viewers IsNot Nothing AndAlso Sheet.ThreadFor.Viewers.Count > 0 Then
+            If Sheet.MainPanel.SmartPanelGroups IsNot Nothing AndAlso Sheet.MainPanel.SmartPanelGroups.Count > 0 Then
 
-                For Each Panel In Sheet.ThreadFor.Viewers
+                For Each Panel In Sheet.MainPanel.SmartPanelGroups
                     If Panel.SmartPanels IsNot Nothing AndAlso Panel.SmartPanels.Count > 0 Then
 
                         For Each aSmartPanel In Panel.SmartPanels
@@ -94,8 +54,8 @@ Partial Public Class DockMultiReport
                                 ' A viewer with an empty server URL never matches. The comparison
                                 ' is ordinal and case-sensitive, and MyServer must not be Nothing.
                                 If Not String.IsNullOrEmpty(SinglePanelViewerSource.ServerUrl) AndAlso String.Equals(MyServer.Url, SinglePanelViewerSource.ServerUrl) Then
-                                    aSmartPanel.ClearPanel()
-                                    If aSmartPanel.IsEmpty Then
+                                    Sheet.ClearPanel(aSmartPanel)
+                                    If aSmartPanel.Controls.Count = 0 Then
                                         Found = True
                                     End If
                                 End If
@@ -122,9 +82,9 @@ Partial Public Class DockMultiReport
 
         For Each Sheet In CVReportSheets
 
-            If Sheet.ThreadFor.Viewers IsNot Nothing AndAlso Sheet.ThreadFor.Viewers.Count > 0 Then
+            If Sheet.MainPanel.SmartPanelGroups IsNot Nothing AndAlso Sheet.MainPanel.SmartPanelGroups.Count > 0 Then
 
-                For Each Panel In Sheet.ThreadFor.Viewers
+                For Each Panel In Sheet.MainPanel.SmartPanelGroups
                     If Panel.SmartPanels IsNot Nothing AndAlso Panel.SmartPanels.Count > 0 Then
 
                         For Each aSmartPanel In Panel.SmartPanels
@@ -143,7 +103,7 @@ Partial Public Class DockMultiReport
 
                                     ' The search stops at the first panel whose data location
                                     ' matches.
-                                    If SinglePanelSheetSource.DataLocation.CheckEquality(MyCheckDataSource.DataLocation) Then
+                                    If SinglePanelSheetSource.DataSourceID = MyCheckDataSource.DataSourceID Then
                                         Return True
                                     End If
 
@@ -176,7 +136,7 @@ Partial Public Class DockMultiReport
             Dim OpenFormInterfaceToCheck As Type
             Dim OpenFormsCollection As System.Windows.Forms.FormCollection
 
-            ParentForm = Me.MapDocumentChecking
+            ParentForm = Me.OwnerForm
 
             If ParentForm IsNot Nothing Then
                 InterfaceToCheck = ParentForm.GetType.GetInterface(GetType(ISolutionClientObjects).FullName)

@@ -156,7 +156,7 @@ Partial Public Class DockMultiReport
                 ' progress bar for this step.
                 SetPanelProgress("Formatting report", False)
             Case CVDocumentEvents.Loading
-                SetPanelProgress(MyMultiReport.Name & "...", True)
+                SetPanelProgress(Me.Text & "...", True)
             ' Every terminal outcome clears the progress bar and then the status text. Without
             ' this, a cancelled or failed run would leave stale progress on the host form.
             Case CVDocumentEvents.Completed, CVDocumentEvents.Cancelled, CVDocumentEvents.Failed

@@ -1,3 +1,4 @@
+' Left out (README): written for a document hosted as an MDI form (MdiChildren, which a docking user control has not); the plain version of each member is in DockMultiReport.Gaps.vb.
 #Region " References "
 Imports OLAP = Cydalio.Win.OLAP
 Imports System.ComponentModel

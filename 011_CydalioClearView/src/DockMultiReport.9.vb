@@ -1,3 +1,4 @@
+' Left out (README): written for another document model (SheetController, TabMain pages as SheetSource, SaveMultiReport, PanelGrouper...: names no part holds); the plain version of the member is in DockMultiReport.Gaps.vb.
 Imports C1.Report
 Imports Cydalio.Win.Connection
 Imports System.Net.Mail

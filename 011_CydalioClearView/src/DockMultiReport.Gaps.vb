@@ -7,4 +7,193 @@ Partial Public Class DockMultiReport
     Private Function ThisDocumentIsNotFromSolution() As Boolean
         Return mvarSolutionFile Is Nothing
     End Function
+
+    ''' <summary>
+    ''' Writes the document's sheets, linked parameters, comments and cascading flag into MySource
+    ''' (its XML is rebuilt and the file written); MySource becomes the document's file.
+    ''' </summary>
+    Public Overrides Sub Save(ByRef MySource As Solutions.SolutionFile)
+        If MySource Is Nothing Then Exit Sub
+        MySource.ReCreateDocument(Me.GetReportSheetTypes(), mvarLinkedParameters, mvarComments, Me.AllowCascading)
+        mvarSolutionFile = MySource
+    End Sub
+
+    ''' <summary>
+    ''' The document saved into its report file, whose path is returned for a mail attachment;
+    ''' an empty string when the document has no file yet.
+    ''' </summary>
+    Public Overrides Function GetNativeMailFile() As String
+        If mvarSolutionFile Is Nothing Then Return String.Empty
+        Me.Save(mvarSolutionFile)
+        Return mvarSolutionFile.FullName
+    End Function
+
+    ''' <summary>
+    ''' Exports the pivot tables of the document (or of the current panel only) to an Excel file;
+    ''' with MyShowDialog the user picks the file, else it goes to the temporary folder.
+    ''' </summary>
+    Public Overrides Sub ExportToExcel(Optional ByVal MySelectedPanel As Boolean = False, Optional ByVal MyShowDialog As Boolean = True)
+        Dim myFileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Me.Text & ".xls")
+        If MyShowDialog Then
+            Using myDialog As New SaveFileDialog
+                myDialog.Filter = "Excel (*.xls)|*.xls"
+                myDialog.FileName = Me.Text & ".xls"
+                If myDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                myFileName = myDialog.FileName
+            End Using
+        End If
+        WriteExcelFile(MySelectedPanel, myFileName)
+    End Sub
+
+    ''' <summary>
+    ''' The document's pivot tables written to an Excel file in the temporary folder, whose path is
+    ''' returned for a mail attachment.
+    ''' </summary>
+    Public Overrides Function GetExcelMailFile() As String
+        Dim myFileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Me.Text & ".xls")
+        WriteExcelFile(False, myFileName)
+        Return myFileName
+    End Function
+
+    Private Sub WriteExcelFile(ByVal MySelectedPanel As Boolean, ByVal MyFileName As String)
+        Dim myBook As New CVExcel
+        If MySelectedPanel Then
+            If Me.CurrentSheet IsNot Nothing AndAlso Me.CurrentSheet.PivotTable IsNot Nothing Then myBook.SaveSheet(Me.CurrentSheet.PivotTable)
+        Else
+            For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
+                If mySheet.MainPanel.SmartPanelGroups Is Nothing Then Continue For
+                For Each myViewer As Win.Controls.SmartPanelViewer In mySheet.MainPanel.SmartPanelGroups
+                    If myViewer.SmartPanels Is Nothing Then Continue For
+                    For Each myPanel As Win.Controls.SmartPanel In myViewer.SmartPanels
+                        If myPanel.Controls.Count > 0 AndAlso TypeOf myPanel.Controls(0) Is Win.OLAP.PivotTable Then myBook.SaveSheet(CType(myPanel.Controls(0), Win.OLAP.PivotTable))
+                    Next
+                Next
+            Next
+        End If
+        myBook.Save(MyFileName)
+    End Sub
+
+    ''' <summary>
+    ''' Prepares a new document after its designer controls exist: its tab menu.
+    ''' </summary>
+    Private Sub InitialiseDocument()
+        Me.InitailiseTabMenu()
+    End Sub
+
+    ''' <summary>
+    ''' The form hosting the document (its parent form, else the form it was made for) when it
+    ''' implements T; else Nothing.
+    ''' </summary>
+    Private Function GetHost(Of T As Class)() As T
+        If TypeOf Me.ParentForm Is T Then Return CType(CObj(Me.ParentForm), T)
+        If TypeOf Me.OwnerForm Is T Then Return CType(CObj(Me.OwnerForm), T)
+        Return Nothing
+    End Function
+
+    Private Sub ResetProgressBar(ByVal MyStatusBar As IStatusBar)
+        MyStatusBar.SetPanelProgress(String.Empty, False)
+    End Sub
+
+    Private Sub ResetStatusBar(ByVal MyStatusBar As IStatusBar)
+        MyStatusBar.SetStatusBarMenus()
+    End Sub
+
+    ''' <summary>
+    ''' An application, selection or drill event of the document changes what the host's ribbon and
+    ''' status bar show: they are set again.
+    ''' </summary>
+    Private Sub HandleCVApplicationEvent(ByVal MyData As Object)
+        Dim myStatusBar As IStatusBar = GetHost(Of IStatusBar)()
+        If myStatusBar IsNot Nothing Then myStatusBar.SetStatusBarMenus()
+    End Sub
+
+    Private Sub HandleCVSelectionEvent(ByVal MyData As Object)
+        HandleCVApplicationEvent(MyData)
+    End Sub
+
+    Private Sub HandleCVDrillEvent(ByVal MyData As Object)
+        HandleCVApplicationEvent(MyData)
+    End Sub
+
+    ''' <summary>
+    ''' Each linked parameter's query, then the queries of the parameters linked to it, fetch their
+    ''' parameter values again.
+    ''' </summary>
+    Protected Sub ExecuteParameterObjects()
+        For Each myPrimary As Cydalio.Solutions.LinkedParameter In Me.LinkedParameters
+            Dim myQuery As Cydalio.Solutions.IQuery = Me.GetParameterQuery(myPrimary.ID)
+            If myQuery Is Nothing Then Continue For
+            myQuery.ExecuteParameters()
+            For Each myLinked As Cydalio.Solutions.LinkedParameter In myPrimary.LinkedParameters
+                Dim myLinkedQuery As Cydalio.Solutions.IQuery = Me.GetParameterQuery(myLinked.ID)
+                If myLinkedQuery IsNot Nothing Then myLinkedQuery.ExecuteParameters()
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A snapshot of the current sheet: a new sheet of this document (IsPage), else a new window.
+    ''' </summary>
+    Public Overrides Sub NewSnapShot(Optional ByVal IsPage As Boolean = True)
+        If Me.CurrentSheet Is Nothing Then Exit Sub
+        Dim mySheets As New Cydalio.Solutions.ReportSheetTypes
+        mySheets.Add(Me.CurrentSheet.GetReportSheet())
+        If IsPage Then
+            Me.AddSheet(mySheets(0), True)
+        Else
+            Me.AddReports(mySheets)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens the sheets as a new document in a window of their own.
+    ''' </summary>
+    Private Sub AddReports(ByVal MySheets As Cydalio.Solutions.ReportSheetTypes)
+        Dim myDocument As New DockMultiReport(mvarOwnerForm, MySheets)
+        Dim myForm As New Form
+        myForm.Text = Me.Text
+        myDocument.Dock = DockStyle.Fill
+        myForm.Controls.Add(myDocument)
+        myForm.Show(mvarOwnerForm)
+    End Sub
+
+    Public Overrides Property Languages() As Cydalio.Common.Constants.LanguageEnum
+        Get
+            Dim myHost As Cydalio.Common.ILocalization = GetHost(Of Cydalio.Common.ILocalization)()
+            If myHost IsNot Nothing Then Return myHost.Languages
+            Return Nothing
+        End Get
+        Set(ByVal value As Cydalio.Common.Constants.LanguageEnum)
+            For Each mySheet As Object In Me.CVReportSheets
+                If TypeOf mySheet Is Cydalio.Common.ILocalization Then CType(mySheet, Cydalio.Common.ILocalization).Languages = value
+            Next
+        End Set
+    End Property
+
+    Public Overrides ReadOnly Property ImageList16() As System.Windows.Forms.ImageList
+        Get
+            Dim myHost As Cydalio.Common.IImageList = GetHost(Of Cydalio.Common.IImageList)()
+            If myHost IsNot Nothing Then Return myHost.ImageList16
+            Return Nothing
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ImageList32() As System.Windows.Forms.ImageList
+        Get
+            Dim myHost As Cydalio.Common.IImageList = GetHost(Of Cydalio.Common.IImageList)()
+            If myHost IsNot Nothing Then Return myHost.ImageList32
+            Return Nothing
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Every sheet runs its queries again, between the LoadingRequested and LoadingDone events.
+    ''' </summary>
+    Public Overrides Sub RefreshAll()
+        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.LoadingRequested, Nothing)
+        For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
+            mySheet.Refresh()
+        Next
+        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.LoadingDone, Nothing)
+    End Sub
 End Class

@@ -83,7 +83,7 @@ Partial Public Class DockMultiReport
             If MyReportSheetTypes.Count > 0 Then
                 ' The solution is taken from the parent of the first sheet type; TryCast yields
                 ' Nothing if that parent is not a Solution.
-                mvarSolution = TryCast(MyReportSheetTypes.Item(0).Parent, Solution)
+                mvarSolution = TryCast(MyReportSheetTypes.Item(0).Tag, Solution)
 
                 Me.InitailiseControlState(MyReportSheetTypes)
 
@@ -128,7 +128,7 @@ Partial Public Class DockMultiReport
             Dim Msg As String = "The selected sheet will be deleted permanently." & vbCrLf
             Msg &= Environment.NewLine
             ' No is the default button, so pressing Enter keeps the sheet.
-            If MessageBox.Show(Msg, Cydalio.Common.Constants.ClearViewCaption, _
+            If MessageBox.Show(Msg, Cydalio.Common.Constants.Files.APPLICATION_NAME, _
                                  MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
                                  MessageBoxDefaultButton.Button2) = DialogResult.No Then
                 Exit Function
