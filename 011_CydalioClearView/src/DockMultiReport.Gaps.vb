@@ -196,4 +196,12 @@ Partial Public Class DockMultiReport
         Next
         OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.LoadingDone, Nothing)
     End Sub
+
+    ''' <summary>
+    ''' The document has changes no file holds yet (a dashboard just made from a report's sheets):
+    ''' its host sets its ribbon and status bar menus again, which show whether it is saved.
+    ''' </summary>
+    Friend Sub SetDocumentChanged()
+        HandleCVApplicationEvent(Nothing)
+    End Sub
 End Class

@@ -89,7 +89,7 @@ Partial Public Class SheetSource
             mvarType = mvarForm.GetType.GetInterface(GetType(ISmartPanel).Name)
             fGetPanel = Not mvarType Is Nothing AndAlso mvarType.IsInterface
             If fGetPanel Then
-                CType(mvarForm, ISmartPanel).OnHeaderClick(e)
+                CType(mvarForm, ISmartPanel).PreparePanelHeaderMenus(e)
                 Exit Sub
             End If
         End If
@@ -103,7 +103,7 @@ Partial Public Class SheetSource
                 mvarFormType = mvarForm.GetType.GetInterface(GetType(ISmartPanel).Name)
                 fGetPanel = Not mvarFormType Is Nothing AndAlso mvarFormType.IsInterface
                 If fGetPanel Then
-                    CType(mvarForm, ISmartPanel).OnHeaderClick(e)
+                    CType(mvarForm, ISmartPanel).PreparePanelHeaderMenus(e)
                     Exit For
                 End If
             Next
@@ -186,7 +186,7 @@ Partial Public Class SheetSource
             mvarType = mvarSmartPanel.Controls.Item(0).GetType.GetInterface(GetType(IQuery).Name)
             fBusy = Not mvarType Is Nothing AndAlso mvarType.IsInterface
             If fBusy Then
-                IQueryInvoke(CType(mvarSmartPanel.Controls.Item(0), IQuery))
+                CType(mvarSmartPanel.Controls.Item(0), IQuery).CancelQuery()
             End If
         End If
 

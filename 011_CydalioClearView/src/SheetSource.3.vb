@@ -14,7 +14,7 @@ Partial Public Class SheetSource
         Select Case MyProperty
             Case CVSmartPanelEvents.CVOLAPResults
                 Dim myForm As Form
-                Dim myFormCollection As FormCollection = Me.SmartPanelsLink.FormCollection
+                Dim myFormCollection As FormCollection = Application.OpenForms
                 Dim myInterface As Type
                 Dim myIsValid As Boolean
 
@@ -75,11 +75,11 @@ Partial Public Class SheetSource
     ''' guards its own panel collection the same way.
     ''' </summary>
     Public Overrides Sub RefreshAll()
-        If SmartPanelViewerCollection Is Nothing Then Exit Sub
-        If SmartPanelViewerCollection.Count <= 0 Then Exit Sub
+        If Me.MainPanel.SmartPanelGroups Is Nothing Then Exit Sub
+        If Me.MainPanel.SmartPanelGroups.Count <= 0 Then Exit Sub
 
         Dim mySmartPanelViewer As SmartPanelViewer
-        For Each mySmartPanelViewer In SmartPanelViewerCollection
+        For Each mySmartPanelViewer In Me.MainPanel.SmartPanelGroups
             RefreshAll(mySmartPanelViewer)
         Next
     End Sub
@@ -132,7 +132,7 @@ Partial Public Class SheetSource
             End If
         End If
 
-        Call Me.ExecuteQuery(CType(mySmartPanel.Controls(0), Cydalio.Solutions.IQuery))
+        Call CType(mySmartPanel.Controls(0), Cydalio.Solutions.IQuery).ExecuteQuery()
 
     End Sub
 
@@ -150,37 +150,15 @@ Partial Public Class SheetSource
     End Sub
 
     Overloads Overrides Sub Execute()
-        If SmartPanelViewerCollection Is Nothing Then Exit Sub
-        If SmartPanelViewerCollection.Count <= 0 Then Exit Sub
+        If Me.MainPanel.SmartPanelGroups Is Nothing Then Exit Sub
+        If Me.MainPanel.SmartPanelGroups.Count <= 0 Then Exit Sub
 
         Dim mySmartPanelViewer As SmartPanelViewer
-        For Each mySmartPanelViewer In SmartPanelViewerCollection
+        For Each mySmartPanelViewer In Me.MainPanel.SmartPanelGroups
             Call Me.Execute(mySmartPanelViewer)
         Next
     End Sub
 
 
-    ''' <summary>
-    ''' This does nothing unless the parent form implements IStatusBar. In that case it only resets
-    ''' the status bar.
-    ''' </summary>
-    Private Sub InitialiseRibbon()
-        Dim myForm As Form
-        Dim myInterface As Type
-        Dim myIsValid As Boolean
-
-        myForm = MyBase.ParentForm
-
-        If myForm Is Nothing Then Exit Sub
-
-        myInterface = myForm.GetType.GetInterface(GetType(IStatusBar).FullName)
-
-        myIsValid = Not myInterface Is Nothing AndAlso myInterface.IsInterface
-
-        If Not myIsValid Then Exit Sub
-
-        Call CType(myForm, IStatusBar).Reset()
-
-    End Sub
 
 End Class

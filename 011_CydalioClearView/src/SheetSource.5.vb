@@ -74,7 +74,7 @@ Partial Public Class SheetSource
 
         End If
 
-        If Utility.IsNullOrEmptyString(MyPivotGraphQuery.PanelID) = True Then
+        If String.IsNullOrEmpty(MyPivotGraphQuery.PanelID) = True Then
 
             Exit Sub
 
@@ -82,7 +82,7 @@ Partial Public Class SheetSource
 
         ' UniqueName is required for every source kind, even though only the pivot table
         ' branch reads it here.
-        If Utility.IsNullOrEmptyString(MyPivotGraphQuery.UniqueName) = True Then
+        If String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName) = True Then
 
             Exit Sub
 
@@ -110,7 +110,7 @@ Partial Public Class SheetSource
                 MyPivotTable = CType(MyPanel.Controls(0), PivotTable)
 
                 ' An unknown UniqueName stops the call without a message.
-                MyPivotMeasure = MyPivotTable.GetMeasure(MyPivotGraphQuery.UniqueName)
+                MyPivotMeasure = GetMeasure(MyPivotTable, MyPivotGraphQuery.UniqueName)
 
                 If MyPivotMeasure Is Nothing Then
 
@@ -120,7 +120,7 @@ Partial Public Class SheetSource
 
                 ' Pivot tables always get a column chart. The other branches use the chart
                 ' type from the query.
-                MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+                MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.PowerGraph)
 
                 If MyPivotGraphSetting Is Nothing Then
 
@@ -132,7 +132,7 @@ Partial Public Class SheetSource
 
                 If MyPivotGraphSetting Is Nothing Then
 
-                    MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.Column)
+                    MyPivotGraphSetting = GetPivotGraphSetting(CurrentMemberGraphType.PowerGraph)
 
                 End If
 
@@ -148,9 +148,9 @@ Partial Public Class SheetSource
                 ' empty. Without this, the first measure would be added to it again.
                 MyPivotMeasure = Nothing
 
-                If Utility.IsNullOrEmptyString(MyPivotGraphQuery.UniqueName2) = False Then
+                If String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName2) = False Then
 
-                    MyPivotMeasure = MyPivotTable.GetMeasure(MyPivotGraphQuery.UniqueName2)
+                    MyPivotMeasure = GetMeasure(MyPivotTable, MyPivotGraphQuery.UniqueName2)
 
                 End If
 
@@ -166,9 +166,9 @@ Partial Public Class SheetSource
 
                     MyPivotGraph.ImageList16 = Me.ImageList16
 
-                    MyPivotGraph.Initialize()
+                    MyPivotGraph.Initialise()
 
-                    MyPivotGraph.Add(mvarCurrentPanel)
+                    MyPivotGraph.SetOwnerPanel(mvarCurrentPanel)
 
                     mvarCurrentPanel.Controls.Add(MyPivotGraph)
 
@@ -201,15 +201,15 @@ Partial Public Class SheetSource
 
                 End If
 
-                MyRankTrendTableGraph = MyRankTrendTable.GetGraph(MyRankTrendTableGraphSetting, MyPivotGraphQuery)
+                MyRankTrendTableGraph = MyRankTrendTable.GetPivotGraph(MyRankTrendTableGraphSetting, MyPivotGraphQuery)
 
                 If MyRankTrendTableGraph Is Nothing = False Then
 
                     MyRankTrendTableGraph.ImageList16 = Me.ImageList16
 
-                    MyRankTrendTableGraph.Initialize()
+                    MyRankTrendTableGraph.Initialise()
 
-                    MyRankTrendTableGraph.Add(mvarCurrentPanel)
+                    MyRankTrendTableGraph.SetOwnerPanel(mvarCurrentPanel)
 
                     mvarCurrentPanel.Controls.Add(MyRankTrendTableGraph)
 
@@ -242,15 +242,15 @@ Partial Public Class SheetSource
 
                 End If
 
-                MyFrequencyDistributionChart = MySegmentationControl.GetGraph(MyFrequencyDistributionChartSetting, MyPivotGraphQuery)
+                MyFrequencyDistributionChart = MySegmentationControl.GetPivotGraph(MyFrequencyDistributionChartSetting, MyPivotGraphQuery)
 
                 If MyFrequencyDistributionChart Is Nothing = False Then
 
                     MyFrequencyDistributionChart.ImageList16 = Me.ImageList16
 
-                    MyFrequencyDistributionChart.Initialize()
+                    MyFrequencyDistributionChart.Initialise()
 
-                    MyFrequencyDistributionChart.Add(mvarCurrentPanel)
+                    MyFrequencyDistributionChart.SetOwnerPanel(mvarCurrentPanel)
 
                     mvarCurrentPanel.Controls.Add(MyFrequencyDistributionChart)
 

@@ -23,7 +23,7 @@ Partial Public Class SheetSource
                 Exit Sub
         End Select
 
-        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID.FindUniqueKey(MyPivotGraphQuery.PanelID)
+        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID(MyPivotGraphQuery.PanelID)
 
         Select Case True
             Case mvarPanel Is Nothing
@@ -41,23 +41,23 @@ Partial Public Class SheetSource
 
         Dim mvarPivotTable As PivotTable = CType(mvarPanel.Controls(0), PivotTable)
         ' An unknown measure name in the table's query definition adds no graph.
-        Dim mvarPieMeasure As Olap.Data.PivotMeasure = mvarPivotTable.QueryDefinition.FindMeasure(MyPivotGraphQuery.UniqueName)
+        Dim mvarPieMeasure As Olap.Data.PivotMeasure = GetMeasure(mvarPivotTable, MyPivotGraphQuery.UniqueName)
         If mvarPieMeasure Is Nothing Then Exit Sub
 
         Dim mvarSetting As New Common.Graph.PivotGraph3DSetting
         If mvarSetting Is Nothing Then Exit Sub
         mvarSetting = CType(mvarSetting.Clone, Common.Graph.PivotGraph3DSetting)
 
-        Dim mvarPivot As PivotGraph3D = mvarPivotTable.CreatePivotGraph3d(mvarSetting, mvarPieMeasure)
+        Dim mvarPivot As PivotGraph3D = mvarPivotTable.GetPivotGraph3D(mvarSetting, mvarPieMeasure)
 
         If mvarPivot IsNot Nothing Then
             mvarPivot.ImageList16 = Me.ImageList16
             ' Layout stays paused while the owner is set and the graph is added, and resumes once
             ' it is in place.
-            mvarPivot.PauseLayout()
+            mvarPivot.SuspendLayout()
             ' The graph goes on the current panel, not on the panel named by PanelID that supplies
             ' the table.
-            mvarPivot.OwnerPanel = mvarCurrentPanel
+            mvarPivot.SetOwnerPanel(mvarCurrentPanel)
             mvarCurrentPanel.Controls.Add(mvarPivot)
             mvarPivot.ResumeLayout()
             TraceSheetAction()
@@ -76,7 +76,7 @@ Partial Public Class SheetSource
                 Exit Sub
         End Select
 
-        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID.FindUniqueKey(MyPivotGraphQuery.PanelID)
+        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID(MyPivotGraphQuery.PanelID)
 
         Select Case True
             Case mvarPanel Is Nothing
@@ -93,11 +93,10 @@ Partial Public Class SheetSource
 
         Dim mvarPivotTable As RankTrendTable = CType(mvarPanel.Controls(0), RankTrendTable)
 
-        Dim mvarPivot As RankQuadrantGraph = mvarPivotTable.CreateRankQuadrantGraph()
+        Dim mvarPivot As RankQuadrantGraph = mvarPivotTable.GetRankQuadrantGraph()
 
         If mvarPivot IsNot Nothing Then
-            mvarPivot.PauseLayout()
-            mvarPivot.OwnerPanel = mvarCurrentPanel
+            mvarPivot.SuspendLayout()
             mvarCurrentPanel.Controls.Add(mvarPivot)
             mvarPivot.ResumeLayout()
             TraceSheetAction()
@@ -107,12 +106,12 @@ Partial Public Class SheetSource
         'returns false when the user keeps a running query
 
         Try
-            If Me.Connections Is Nothing Then Return True
-            If Me.Connections.Panels Is Nothing Then Return True
-            If Me.Connections.Panels.Count <= 0 Then Return True
+            If Me.MainPanel Is Nothing Then Return True
+            If Me.MainPanel.SmartPanelGroups Is Nothing Then Return True
+            If Me.MainPanel.SmartPanelGroups.Count <= 0 Then Return True
 
             Dim mvarConfirmed As Boolean = False
-            For Each mvarViewer As SmartPanelViewer In Me.Connections.Panels
+            For Each mvarViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
                 If mvarViewer.SmartPanels.Count > 0 Then
                     Dim mvarQueryType As Type
                     Dim mvarId As Solutions.IQuery
@@ -145,7 +144,7 @@ Partial Public Class SheetSource
                                         End If
                                     End If
 
-                                    SolutionProject.Sources.CancelQuery(mvarId)
+                                    mvarId.CancelQuery()
                                     mvarConfirmed = True
 
                                     If mvarForm IsNot Nothing Then
@@ -168,33 +167,6 @@ Partial Public Class SheetSource
         Return True
     End Function
 
-    Protected Overrides Sub DropItemOnCurrentPanel(ByVal MySource As Solutions.SolutionFile)
-        Dim mvarType As Solutions.ReportPanelType
-        Dim mvarSelect As DialogSelectSolutionObject
-        Dim mvarStatus As Boolean
-
-        mvarType = Nothing
-        mvarSelect = New DialogSelectSolutionObject(Me.Connections, Me.ImageList16, MySource)
-        Try
-            mvarSelect.ShowDialog(Me)
-            mvarStatus = mvarSelect.HasSelection
-            If mvarStatus Then
-                mvarType = CType(mvarSelect.SelectedReport, Solutions.ReportPanelType)
-            End If
-        Finally
-            ' The dialog is disposed even if ShowDialog throws.
-            mvarStatus = mvarSelect IsNot Nothing
-            If mvarStatus Then mvarSelect.Dispose()
-        End Try
-
-        ' The type stays Nothing when the dialog closes without a selection, so nothing is added.
-        mvarStatus = mvarType IsNot Nothing
-
-        If Not mvarStatus Then Exit Sub
-
-        mvarCurrentPanel.AddItem(mvarType)
-        AddPanelSource(mvarCurrentPanel)
-    End Sub
 
 
 End Class

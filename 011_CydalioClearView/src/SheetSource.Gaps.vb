@@ -20,4 +20,179 @@ Partial Public Class SheetSource
             MyControl.Dispose()
         Next
     End Sub
+
+    ''' <summary>
+    ''' The group of the current panel, else the sheet's first group; Nothing on a sheet without groups.
+    ''' </summary>
+    Private ReadOnly Property ActiveViewer() As SmartPanelViewer
+        Get
+            If Me.CurrentPanel IsNot Nothing AndAlso Me.CurrentPanel.SmartPanelViewer IsNot Nothing Then Return Me.CurrentPanel.SmartPanelViewer
+            If Me.MainPanel.SmartPanelGroups Is Nothing OrElse Me.MainPanel.SmartPanelGroups.Count = 0 Then Return Nothing
+            Return CType(Me.MainPanel.SmartPanelGroups(0), SmartPanelViewer)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True when the sheet has no query at MyIndex (counting the panels that hold one, group by group)
+    ''' or that query has no command text yet.
+    ''' </summary>
+    Private Function IsQueryEmpty(ByVal MyIndex As Integer) As Boolean
+        Dim myQueries As New List(Of Cydalio.Solutions.IQuery)
+        If Me.MainPanel.SmartPanelGroups IsNot Nothing Then
+            For Each myViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                For Each myPanel As SmartPanel In myViewer.SmartPanels
+                    If myPanel.Controls.Count > 0 AndAlso TypeOf myPanel.Controls(0) Is Cydalio.Solutions.IQuery Then myQueries.Add(CType(myPanel.Controls(0), Cydalio.Solutions.IQuery))
+                Next
+            Next
+        End If
+        If MyIndex >= myQueries.Count Then Return True
+        Return String.IsNullOrEmpty(myQueries(MyIndex).CommandText)
+    End Function
+
+    ''' <summary>
+    ''' The measure of the table's result with that name; Nothing when it shows none.
+    ''' </summary>
+    Private Function GetMeasure(ByVal MyPivotTable As Cydalio.Win.OLAP.PivotTable, ByVal MyName As String) As Cydalio.Olap.Data.PivotMeasure
+        If MyPivotTable.PivotData Is Nothing OrElse MyPivotTable.PivotData.PivotMeasures Is Nothing Then Return Nothing
+        Return MyPivotTable.PivotData.PivotMeasures.Find(Function(m) String.Equals(m.Name, MyName))
+    End Function
+
+    ''' <summary>
+    ''' The document's graph setting for that graph type.
+    ''' </summary>
+    Private Function GetPivotGraphSetting(ByVal MyGraphType As Cydalio.Solutions.CurrentMemberGraphType) As Cydalio.Common.Graph.PivotGraphSetting
+        If OwnerDocument Is Nothing Then Return Nothing
+        Return OwnerDocument.PivotGraphSetting(MyGraphType)
+    End Function
+
+    ''' <summary>
+    ''' After a graph joins a panel, the groups and their panels are laid out again.
+    ''' </summary>
+    Private Sub SetReportLayout_Free()
+        If Me.MainPanel.SmartPanelGroups Is Nothing Then Exit Sub
+        For Each myViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+            If myViewer.SmartPanels IsNot Nothing AndAlso myViewer.SmartPanels.Count > 1 Then myViewer.ArrangePanels()
+        Next
+        If Me.MainPanel.SmartPanelGroups.Count > 1 Then Me.MainPanel.ArrangePanelGroups()
+    End Sub
+
+    ''' <summary>
+    ''' A graph added to the sheet: its layout is set again and the panel reported as executed.
+    ''' </summary>
+    Private Sub TraceSheetAction()
+        SetReportLayout_Free()
+        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.SmartPanelExecuted, mvarCurrentPanel)
+    End Sub
+
+    ''' <summary>
+    ''' An object dropped on the current panel: a data source or a report file goes to the drop
+    ''' hook of its kind.
+    ''' </summary>
+    Private Sub AddNewPanel(ByVal MyObject As Object)
+        If TypeOf MyObject Is Cydalio.Solutions.DataSource Then
+            DropItemOnCurrentPanel(CType(MyObject, Cydalio.Solutions.DataSource))
+        ElseIf TypeOf MyObject Is Cydalio.Solutions.SolutionFile Then
+            DropItemOnCurrentPanel(CType(MyObject, Cydalio.Solutions.SolutionFile))
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The panel that received a drop runs its query.
+    ''' </summary>
+    Private Sub AddPanelFromDrag(ByVal MyPanel As SmartPanel)
+        If MyPanel.Controls.Count > 0 Then Me.Execute(MyPanel)
+    End Sub
+
+    Public Overrides Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum
+        Get
+            Return OwnerDocument.ColorSchema
+        End Get
+        Set(ByVal value As Cydalio.Common.Constants.ColorSchemaEnum)
+            Me.MainPanel.ColorSchema = value
+            If Me.MainPanel.SmartPanelGroups Is Nothing Then Exit Property
+            For Each myViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+                myViewer.ColorSchema = value
+                For Each myPanel As SmartPanel In myViewer.SmartPanels
+                    myPanel.ColorSchema = value
+                    If myPanel.Controls.Count > 0 AndAlso TypeOf myPanel.Controls(0) Is Cydalio.Common.IColorSchema Then CType(myPanel.Controls(0), Cydalio.Common.IColorSchema).ColorSchema = value
+                Next
+            Next
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The SQL query of a SQL Server data source, with no filter or sort yet.
+    ''' </summary>
+    Public Overrides Function GetSQLData(ByVal MyDataSource As Cydalio.Solutions.DataSource) As Win.OLAP.SQLData
+        Dim mySQLData As New Win.OLAP.SQLData
+        mySQLData.DataSource = MyDataSource
+        mySQLData.SortSQL = String.Empty
+        mySQLData.FilterSQL = String.Empty
+        Return mySQLData
+    End Function
+
+    Public Overrides ReadOnly Property IsRemovePanelEnabled() As Boolean
+        Get
+            Return Me.ReportSheetType.Type = Cydalio.Solutions.ReportSheetTypeEnum.SingleReport AndAlso Me.CurrentPanel IsNot Nothing
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A new group with one panel at the end of the sheet.
+    ''' </summary>
+    Public Overrides Sub AddGroup()
+        Dim myViewer As New SmartPanelViewer
+        myViewer.ColorSchema = Me.ColorSchema
+        Me.MainPanel.SmartPanelGroups.Add(myViewer)
+        Me.AddPanel(myViewer)
+        Me.MainPanel.ArrangePanelGroups()
+    End Sub
+
+    ''' <summary>
+    ''' A new empty panel, uniquely named, in MyViewer (Nothing: the current group), made current.
+    ''' </summary>
+    Public Overrides Sub AddPanel(ByVal MyViewer As SmartPanelViewer)
+        If MyViewer Is Nothing Then MyViewer = Me.ActiveViewer
+        If MyViewer Is Nothing Then Exit Sub
+        Dim myPanel As New SmartPanel(MyViewer)
+        Dim myHeader As New CPHeader()
+        myHeader.Text = GetUniquePanelName()
+        myPanel.Text = myHeader.Text
+        myPanel.CPHeaders.Add(myHeader)
+        AddHandler myPanel.DragDrop, AddressOf OnSmartPanelDragDrop
+        AddHandler myPanel.DragOver, AddressOf OnSmartPanelDragOver
+        AddHandler myPanel.HeaderClick, AddressOf OnSmartPanelHeaderClick
+        AddHandler myPanel.BusyClick, AddressOf OnSmartPanelBusyClick
+        AddHandler myPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
+        AddHandler myPanel.PanelChanged, AddressOf OnSmartPanelChanged
+        MyViewer.SmartPanels.Add(myPanel)
+        If MyViewer.SmartPanels.Count > 1 Then MyViewer.ArrangePanels()
+        OnSmartPanelChanged(myPanel, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Removes a group (Nothing: the current one) with its panels; the last group stays. With
+    ''' MyFire the user confirms first.
+    ''' </summary>
+    Public Overrides Sub RemoveGroup(ByVal MyViewer As SmartPanelViewer, Optional ByVal MyFire As Boolean = True)
+        If MyViewer Is Nothing Then MyViewer = Me.ActiveViewer
+        If MyViewer Is Nothing OrElse Me.MainPanel.SmartPanelGroups.Count <= 1 Then Exit Sub
+        If MyFire AndAlso MessageBox.Show("The selected Panelgroup will be deleted permanently." & vbCrLf & "The Panelgroup has " & MyViewer.SmartPanels.Count.ToString & " panel(s) inside." & vbCrLf & "Are you sure ?", "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.No Then Exit Sub
+        For Each myPanel As SmartPanel In MyViewer.SmartPanels
+            Me.ClearPanel(myPanel, False)
+        Next
+        Me.MainPanel.SmartPanelGroups.Remove(MyViewer)
+        MyViewer.Dispose()
+        Me.MainPanel.ArrangePanelGroups()
+        MyViewer = CType(Me.MainPanel.SmartPanelGroups(0), SmartPanelViewer)
+        If MyViewer.SmartPanels.Count > 0 Then OnSmartPanelChanged(MyViewer.SmartPanels(0), EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' The graph of the query, in a new panel of the current group when MyCreatePanel.
+    ''' </summary>
+    Public Overrides Sub AddPivotGraph2dMore(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraphQuery, Optional ByVal MyCreatePanel As Boolean = False)
+        If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
+        Me.AddPivotGraph2d(MyPivotGraphQuery)
+    End Sub
 End Class
