@@ -85,23 +85,6 @@ Partial Public Class PowerWindow
         End If
     End Sub
 
-    Private Sub OnMeClosing(ByVal MySender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Try
-            Dim blnIsMinimized As Boolean
-            blnIsMinimized = (Me.WindowState = FormWindowState.Minimized)
-            If blnIsMinimized Then
-                Me.WindowState = FormWindowState.Normal
-            End If
-            ' Restoring first forces a real state change, because setting Minimized on a
-            ' window that is already minimised does nothing. Either way the window ends up
-            ' minimised.
-            Me.WindowState = FormWindowState.Minimized
-            If Me.TaskBarWindow IsNot Nothing Then
-                Me.TaskBarWindow.ShowForm()
-            End If
-        Catch ex As Exception
-        End Try
-    End Sub
 
 
     Private Sub OnHistoryClick(ByVal MySender As Object, ByVal e As System.EventArgs)
@@ -162,23 +145,23 @@ Partial Public Class PowerWindow
     End Sub
 
     Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
-        Me.lblGeneralMessage.Text = MyText
+        Me.SBPanelStatus.Text = MyText
 
         If MySetProgressBar Then
             ' The label is read back after being set, so the test sees the new text. For
             ' example, "Loading..." gives 50 and "" gives 0. When MySetProgressBar is False,
             ' the value is 0 whatever the text.
-            If Me.lblGeneralMessage.Text = "" Then
-                progMain.Value = 0
+            If Me.SBPanelStatus.Text = "" Then
+                SBProgressBar.Value = 0
             Else
-                progMain.Value = 50
+                SBProgressBar.Value = 50
             End If
         Else
-            progMain.Value = 0
+            SBProgressBar.Value = 0
         End If
         ' Refresh repaints at once, so the message and progress show even while the UI thread
         ' stays busy with the work that follows.
-        picMain.Refresh()
+        Me.SBPanelStatus.Invalidate()
     End Sub
 
 #End Region

@@ -1,3 +1,4 @@
+' Left out (README): written for another window designer (GetWord captions, status labels and table members this window does not hold); the plain version of the member is in PowerWindow.Gaps.vb.
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.OLAP.Source
 Imports Cydalio.Common

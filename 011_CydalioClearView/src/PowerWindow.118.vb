@@ -1,3 +1,4 @@
+' Left out (README): a handler of another window's Home tab that nothing wires (no AddHandler, Handles or building caller reaches it), resting on names of another design.
 Imports C1.Win.C1Command
 
 Imports Cydalio.Solutions

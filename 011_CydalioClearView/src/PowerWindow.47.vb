@@ -1,3 +1,4 @@
+' Left out (README): menus of another window designer that nothing building reaches (their caller, the other design's InitialiseRibbon in PowerWindow.113.Other, is left out too), resting on names no part holds.
 Imports C1.Win.C1Chart
 Imports C1.Win.C1Excel
 Imports System.Data.OleDb

@@ -1,3 +1,4 @@
+' Left out (README): written for another window designer (GetWord captions, status labels and table members this window does not hold); the plain version of the member is in PowerWindow.Gaps.vb.
 #Region "Imports"
 Imports C1.Win.C1Command
 Imports Cydalio.Common

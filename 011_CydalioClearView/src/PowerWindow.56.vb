@@ -170,27 +170,6 @@ Partial Public Class PowerWindow
 
 #Region " DisplayError "
 
-    Friend Sub DisplayError(ByRef MyData As Object)
-        If MyData Is Nothing Then
-            Return
-        End If
-        Try
-            ' The interface is looked up by its full name, and the cast below can still fail.
-            ' Any exception in this block is swallowed, so the user then sees no message at
-            ' all.
-            Dim MyType1 As Type = MyData.GetType.GetInterface(GetType(IErrorInfoBase).FullName)
-            Dim MyIsErrorInfoBase As Boolean = MyType1 IsNot Nothing AndAlso MyType1.IsInterface
-            Dim MyInfo As IErrorInfoBase
-            ' Data that does not implement IErrorInfoBase is ignored silently.
-            If MyIsErrorInfoBase Then
-                MyInfo = CType(MyData, IErrorInfoBase)
-                MessageBox.Show(MyInfo.ErrorMessage, "PowerPanels", MessageBoxButtons.OK,
-                                MessageBoxIcon.Error)
-                Return
-            End If
-        Catch ex As Exception
-        End Try
-    End Sub
 
 #End Region
 

@@ -1,0 +1,42 @@
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerWindow
+
+    ''' <summary>
+    ''' The window's documents take its language, and the connection dialogs the thread's culture.
+    ''' (PowerWindow.50 holds the captions of another designer's controls and stays out of the build.)
+    ''' </summary>
+    Public Sub ResetLanguage() Implements Cydalio.Common.ILocalization.ResetLanguage
+        For Each MyPage As Object In Me.DockingTabFill.TabPages
+            If TypeOf MyPage Is Cydalio.Common.ILocalization Then CType(MyPage, Cydalio.Common.ILocalization).Languages = Me.Languages
+        Next
+        Cydalio.Win.Connection.ConnectonCulture.ResetLanguage(System.Threading.Thread.CurrentThread.CurrentUICulture)
+    End Sub
+
+    ''' <summary>
+    ''' The ribbon follows the current object: the table, sparkline, chart and analysis tabs show
+    ''' while their object is current. (PowerWindow.113 updates another designer's tabs.)
+    ''' </summary>
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        If mvarIsStartup Then Return
+        Me.RCTTable.Visible = Me.PivotTable IsNot Nothing
+        Me.RCTSparkline.Visible = Me.PivotTable IsNot Nothing
+        Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
+        Me.RCTAnalysis.Visible = Me.SegmentationControl IsNot Nothing OrElse Me.RankTrendTable IsNot Nothing
+    End Sub
+
+    ''' <summary>
+    ''' The status bar shows the server, database and cube of the current table, blank without one.
+    ''' (PowerWindow.111 fills another designer's labels.)
+    ''' </summary>
+    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
+        Me.SBPanelServer.Text = String.Empty
+        Me.SBPanelDatabase.Text = String.Empty
+        Me.SBPanelCube.Text = String.Empty
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing OrElse MyTable.Cube Is Nothing Then Exit Sub
+        Me.SBPanelServer.Text = MyTable.Cube.Server.NetworkName
+        Me.SBPanelDatabase.Text = MyTable.Cube.Database.Name
+        Me.SBPanelCube.Text = MyTable.Cube.Name
+    End Sub
+End Class
