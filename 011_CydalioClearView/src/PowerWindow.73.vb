@@ -1,3 +1,4 @@
+' Left out (README): the window's handler of table events written for another window design (status indicators, other event names, explorers and documents by name: names no part holds); the plain version is in PowerWindow.Gaps.vb.
 Imports Cydalio.Common.ErrorInfo
 Imports Cydalio.Common.Graph
 Imports Cydalio.Olap.Data

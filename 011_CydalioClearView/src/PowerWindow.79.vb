@@ -41,25 +41,6 @@ Partial Public Class PowerWindow
             Return MySender
         End Get
     End Property
-    ''' <summary>
-    ''' Returns Nothing when no report sheet is selected. If a sheet is selected, its pivot graph
-    ''' must be a RankQuadrantGraph, or CType throws InvalidCastException.
-    ''' </summary>
-    Public ReadOnly Property RankQuadrantGraph() As RankQuadrantGraph
-        Get
-            Dim MyReportSheet As CVReportSheet
-            Dim MySender As RankQuadrantGraph
-
-            MyReportSheet = CType(SelectedReportSheet, CVReportSheet)
-            If MyReportSheet Is Nothing Then
-                MySender = Nothing
-            Else
-                MySender = CType(MyReportSheet.PivotGraph, RankQuadrantGraph)
-            End If
-
-            Return MySender
-        End Get
-    End Property
 #End Region
 
 End Class

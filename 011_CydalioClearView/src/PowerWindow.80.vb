@@ -55,67 +55,6 @@ Partial Public Class PowerWindow
 
 #Region " ISQLTableEvents "
 
-    ''' <summary>
-    ''' Turns query stage events into status bar progress text. Events are ignored unless the sender
-    ''' has a panel of exactly type SmartPanel with a non-empty ID.
-    ''' </summary>
-    Public Sub OnSQLTableEvents(ByRef MySender As Cydalio.Win.OLAP.SQLTable, _
-                    ByVal MyProperty As Cydalio.Win.OLAP.SQLTableEvents, _
-                    ByRef MyData As Object) Implements Cydalio.Win.OLAP.ISQLTableEvents.OnSQLTableEvents
-
-        Dim MySmartPanel As SmartPanel
-        Dim MyPanelID As String
-
-        Dim MyError As ApplicationError
-
-        If MySender Is Nothing Then
-            Exit Sub
-        ElseIf MySender.SmartPanel Is Nothing Then
-            Exit Sub
-        ElseIf MySender.SmartPanel.GetType IsNot GetType(SmartPanel) Then
-            Exit Sub
-        End If
-
-        MySmartPanel = CType(MySender.SmartPanel, SmartPanel)
-
-        MyPanelID = MySmartPanel.ID
-
-        If String.IsNullOrEmpty(MyPanelID) Then Exit Sub
-
-        Select Case MyProperty
-            Case SQLTableEvents.AnalyzingSQL
-                SetPanelProgress("Analyzing query...", True)
-            ' No progress change here, so the analyzing text stays up until the next stage
-            ' replaces it.
-            Case SQLTableEvents.AnalyzingCompleted
-            Case SQLTableEvents.ExecutingQuery
-                SetPanelProgress("Executing query...", True)
-            Case SQLTableEvents.Display
-                SetPanelProgress("Displaying...", True)
-            Case SQLTableEvents.ExecutingCompleted
-                ' Execution end, display end, errors and cancellation all clear the text and turn
-                ' progress off.
-                SetPanelProgress(String.Empty, False)
-            Case SQLTableEvents.DisplayCompleted
-                SetPanelProgress(String.Empty, False)
-            Case SQLTableEvents.DisplayError
-                ' A dialog is shown only when the error has a message.
-                If MyData IsNot Nothing Then
-                    MyError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
-                    If Not String.IsNullOrEmpty(MyError.Description) Then
-                        MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
-                    End If
-                End If
-                ' MessageBox.Show is modal, so the progress indicator stays on until the user
-                ' closes the error dialog.
-                SetPanelProgress(String.Empty, False)
-            Case SQLTableEvents.QueryCancelled
-                SetPanelProgress(String.Empty, False)
-            Case SQLTableEvents.CancellingQuery
-                SetPanelProgress("Cancelling query...", True)
-            Case Else
-        End Select
-    End Sub
 
 #End Region
 

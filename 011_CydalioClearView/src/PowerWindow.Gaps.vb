@@ -39,4 +39,44 @@ Partial Public Class PowerWindow
         Me.SBPanelDatabase.Text = MyTable.Cube.Database.Name
         Me.SBPanelCube.Text = MyTable.Cube.Name
     End Sub
+
+    ''' <summary>
+    ''' A table of the window reports its query: the status bar shows the step, an error is shown in a
+    ''' message box, and at the end the ribbon and status bar follow the result. (PowerWindow.73, .78,
+    ''' .80 and .86 handle the events of another window design.)
+    ''' </summary>
+    Private Sub ShowQueryEvent(ByVal MyEvent As String, ByVal MyData As Object)
+        Select Case MyEvent
+            Case "AnalysingQuery" : SetPanelProgress("Analyzing query...", True)
+            Case "ExecutingQuery" : SetPanelProgress("Executing query...", True)
+            Case "DisplayingCellset", "ExtractingCellSet", "Displaying" : SetPanelProgress("Displaying...", True)
+            Case "ExecutionCancelling" : SetPanelProgress("Cancelling query...", True)
+            Case "ExecutionError"
+                Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
+                If MyError IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyError.Description) Then MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                SetPanelProgress("", False)
+            Case "ExecutionCompleted", "ExecutionCancelled"
+                SetPanelProgress("", False)
+                Me.InitialiseRibbon()
+                Me.SetStatusBarMenus()
+            Case Else
+                Me.InitialiseRibbon()
+        End Select
+    End Sub
+
+    Public Sub OnPivotTableEvents(ByRef MySender As PivotTable, ByVal MyProperty As PivotTableEvents, ByRef MyData As Object) Implements IPivotTableEvents.OnPivotTableEvents
+        ShowQueryEvent(MyProperty.ToString(), MyData)
+    End Sub
+
+    Public Sub OnRankTrendTableEvents(ByRef MySender As RankTrendTable, ByVal MyProperty As RankTrendTableEvents, ByRef MyData As Object) Implements IRankTrendTableEvents.OnRankTrendTableEvents
+        ShowQueryEvent(MyProperty.ToString(), MyData)
+    End Sub
+
+    Public Sub OnSQLTableEvents(ByRef MySender As SQLTable, ByVal MyProperty As SQLTableEvents, ByRef MyData As Object) Implements ISQLTableEvents.OnSQLTableEvents
+        ShowQueryEvent(MyProperty.ToString(), MyData)
+    End Sub
+
+    Public Sub OnSegmentationControlEvents(ByVal MySender As Cydalio.BIAnalysis.Segmentation.SegmentationControl, ByVal MyProperty As Cydalio.BIAnalysis.Segmentation.SegmentationEvents, ByRef MyData As Object) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnSegmentationControlEvents
+        ShowQueryEvent(MyProperty.ToString(), MyData)
+    End Sub
 End Class
