@@ -123,9 +123,9 @@ Partial Public Class PowerWindow
         If MenuCopyPanel IsNot Nothing Then Return
 
         MenuCopyPanel = New System.Windows.Forms.ToolStripMenuItem("")
-        MenuCopyPanel.Image = CopyIcon.ToBitmap()
+        MenuCopyPanel.Image = My.Resources.ImageCopy
         MenuPastePanel = New System.Windows.Forms.ToolStripMenuItem("")
-        MenuPastePanel.Image = PasteIcon.ToBitmap()
+        MenuPastePanel.Image = My.Resources.ImagePaste
         MenuPastePanelMembers = New System.Windows.Forms.ToolStripMenuItem("")
         MenuClosePanel = New System.Windows.Forms.ToolStripMenuItem("")
         MenuRankQuadrantGraph = New System.Windows.Forms.ToolStripMenuItem("")

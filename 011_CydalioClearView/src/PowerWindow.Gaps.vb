@@ -79,4 +79,34 @@ Partial Public Class PowerWindow
     Public Sub OnSegmentationControlEvents(ByVal MySender As Cydalio.BIAnalysis.Segmentation.SegmentationControl, ByVal MyProperty As Cydalio.BIAnalysis.Segmentation.SegmentationEvents, ByRef MyData As Object) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnSegmentationControlEvents
         ShowQueryEvent(MyProperty.ToString(), MyData)
     End Sub
+
+    ''' <summary>
+    ''' A click on a panel header opens the panel menu (copy, paste, close, refresh, new window,
+    ''' insert, graphs, properties) at the click. (PowerWindow.51 fills another designer's menus.)
+    ''' </summary>
+    Friend Sub PreparePanelHeaderMenus(ByVal e As Cydalio.Win.Controls.CPHeaderClickEventArgs) Implements ISmartPanel.PreparePanelHeaderMenus
+        CreatePanelHeaderMenus()
+        If e Is Nothing Then Exit Sub
+        Dim MyMenu As New ContextMenuStrip
+        MyMenu.Items.AddRange(New ToolStripItem() {MenuCopyPanel, MenuPastePanel, MenuPastePanelMembers, MenuClosePanel, MenuRefreshPanel, MenuNewWindow, MenuInsert, MenuRankQuadrantGraph, MenuCurrentMemberGraph, MenuPanelProperties})
+        MyMenu.Show(Cursor.Position)
+    End Sub
+
+    Private mvarColorSchema As Cydalio.Common.Constants.ColorSchemaEnum
+
+    ''' <summary>
+    ''' The window's colour schema, handed to each document it shows. (PowerWindow.114 also sets
+    ''' another designer's stylist panes.)
+    ''' </summary>
+    Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
+        Get
+            Return mvarColorSchema
+        End Get
+        Set(ByVal MyValue As Cydalio.Common.Constants.ColorSchemaEnum)
+            mvarColorSchema = MyValue
+            For Each MyPage As Object In Me.DockingTabFill.TabPages
+                If TypeOf MyPage Is Cydalio.Common.IColorSchema Then CType(MyPage, Cydalio.Common.IColorSchema).ColorSchema = MyValue
+            Next
+        End Set
+    End Property
 End Class
