@@ -40,14 +40,14 @@ Partial Public Class PowerWindow
 #Region "Tooltip"
     Public ReadOnly Property C1SuperTooltip As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
         Get
-            Return Me.SuperTooltip
+            Return mvarCaller.C1SuperTooltip
         End Get
     End Property
 
     Public Property ShowToolTips As Boolean Implements ISuperToolTip.ShowToolTips
         Get
-            ' The setting is read from MainWindow, not stored on this form.
-            Return MainWindow.ShowSuperToolTip
+            ' The setting is read from the main window, not stored on this form.
+            Return mvarCaller.ShowToolTips
         End Get
         Set(ByVal value As Boolean)
 
@@ -59,8 +59,8 @@ Partial Public Class PowerWindow
 #Region "Licensing"
     Public ReadOnly Property License As Cydalio.Common.Constants.LicenseEnum Implements ILicense.License
         Get
-            ' The licence comes from MainWindow rather than being held per window.
-            Return MainWindow.LicenseType
+            ' The licence comes from the main window rather than being held per window.
+            Return mvarCaller.License
         End Get
     End Property
 #End Region

@@ -148,10 +148,10 @@ Partial Public Class PowerWindow
   ''' </summary>
   Public ReadOnly Property CurrentDocument() As IBaseDocument Implements ICurrentObjects.CurrentDocument
     Get
-      If Not Me.DockingManager1.ActiveWindow Is Nothing Then
-        Dim DocumentInterface As Type = Me.DockingManager1.ActiveWindow.GetType.GetInterface(GetType(IBaseDocument).ToString)
+      If Not Me.DockingTabFill.SelectedTab Is Nothing Then
+        Dim DocumentInterface As Type = Me.DockingTabFill.SelectedTab.GetType.GetInterface(GetType(IBaseDocument).ToString)
         If Not DocumentInterface Is Nothing AndAlso DocumentInterface.IsInterface Then
-          Return DirectCast(Me.DockingManager1.ActiveWindow, IBaseDocument)
+          Return DirectCast(Me.DockingTabFill.SelectedTab, IBaseDocument)
         Else
           Return Nothing
         End If
@@ -173,7 +173,7 @@ Partial Public Class PowerWindow
       If doc Is Nothing Then
         Return Nothing
       Else
-        Return doc.ReportSheet
+        Return doc.CurrentSheet
       End If
     End Get
   End Property
@@ -185,7 +185,7 @@ Partial Public Class PowerWindow
       Dim ss As CVReportSheet
       ss = CurrentSheet
       If Not ss Is Nothing Then
-        Return ss.PanelGrouper
+        Return ss.MainPanel
       Else
         Return Nothing
       End If
@@ -197,7 +197,7 @@ Partial Public Class PowerWindow
       Dim ss As CVReportSheet
       ss = CurrentSheet
       If Not ss Is Nothing Then
-        Return ss.PanelViewer
+        Return If(ss.CurrentPanel Is Nothing, Nothing, ss.CurrentPanel.SmartPanelViewer)
       Else
         Return Nothing
       End If
@@ -209,7 +209,7 @@ Partial Public Class PowerWindow
       Dim ss As CVReportSheet
       ss = CurrentSheet
       If Not ss Is Nothing Then
-        Return ss.Panel
+        Return ss.CurrentPanel
       Else
         Return Nothing
       End If

@@ -38,57 +38,57 @@ Partial Public Class PowerWindow
         Get
             ' A new explorer is added only while the left panel has no selected panel, so repeated
             ' reads reuse the existing one.
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New SegmentationExplorer(CType(Me, IPowerPanel)))
+            If DockingTabLeft.SelectedTab Is Nothing Then
+                DockingTabLeft.TabPages.Add(New SegmentationExplorer(mvarCaller))
                 ' The title is set through SelectedPanel, so this relies on Add leaving the new
                 ' explorer selected.
-                LeftPanel.SelectedPanel.Text = "Segmentation"
+                DockingTabLeft.SelectedTab.Text = "Segmentation"
             End If
             ' Nothing is created on this path once a panel is selected.
-            Return LeftPanel.SelectedPanel
+            Return DockingTabLeft.SelectedTab
         End Get
     End Property
 
     Public ReadOnly Property DistributionExplorer() As DistributionExplorer Implements IExplorers.DistributionExplorer
         Get
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New DistributionExplorer(CType(Me, IPowerPanel)))
-                LeftPanel.SelectedPanel.Text = "Distribution"
+            If DockingTabLeft.SelectedTab Is Nothing Then
+                DockingTabLeft.TabPages.Add(New DistributionExplorer(mvarCaller))
+                DockingTabLeft.SelectedTab.Text = "Distribution"
             End If
-            Return LeftPanel.SelectedPanel
+            Return DockingTabLeft.SelectedTab
         End Get
     End Property
 
 
     Public ReadOnly Property Graph3DStylesExplorer() As Graph3DStylesExplorer
         Get
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New Graph3DStylesExplorer(CType(Me, IPowerPanel)))
+            If DockingTabLeft.SelectedTab Is Nothing Then
+                DockingTabLeft.TabPages.Add(New Graph3DStylesExplorer(mvarCaller))
                 ' The 2D and 3D style explorers share the title "Graph Styles".
-                LeftPanel.SelectedPanel.Text = "Graph Styles"
+                DockingTabLeft.SelectedTab.Text = "Graph Styles"
             End If
-            Return LeftPanel.SelectedPanel
+            Return DockingTabLeft.SelectedTab
         End Get
     End Property
 
     Public ReadOnly Property RankTrendExplorer() As RankTrendExplorer
         Get
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New RankTrendExplorer(CType(Me, IPowerPanel)))
-                LeftPanel.SelectedPanel.Text = "Rank Trend Analysis"
+            If DockingTabLeft.SelectedTab Is Nothing Then
+                DockingTabLeft.TabPages.Add(New RankTrendExplorer(mvarCaller))
+                DockingTabLeft.SelectedTab.Text = "Rank Trend Analysis"
             End If
-            Return LeftPanel.SelectedPanel
+            Return DockingTabLeft.SelectedTab
         End Get
     End Property
 
     Public ReadOnly Property SnapshotExplorer() As SnapshotExplorer
 
         Get
-            If LeftPanel.SelectedPanel Is Nothing Then
-                LeftPanel.Add(New SnapshotExplorer(CType(Me, IPowerPanel)))
-                LeftPanel.SelectedPanel.Text = "Snapshot"
+            If DockingTabLeft.SelectedTab Is Nothing Then
+                DockingTabLeft.TabPages.Add(New SnapshotExplorer(mvarCaller))
+                DockingTabLeft.SelectedTab.Text = "Snapshot"
             End If
-            Return LeftPanel.SelectedPanel
+            Return DockingTabLeft.SelectedTab
         End Get
     End Property
 

@@ -24,13 +24,12 @@ Partial Public Class PowerWindow
         Get
             Dim mvarSheet As Cydalio.Win.OLAP.Source.CVReportSheet
 
-            ' The active MDI child must be a CVReportSheet or Nothing, otherwise CType throws.
-            mvarSheet = CType(Me.ActiveMdiChild, Cydalio.Win.OLAP.Source.CVReportSheet)
+            mvarSheet = Me.CurrentSheet
             If mvarSheet Is Nothing Then Return Nothing
-            If mvarSheet.CurrentObject Is Nothing Then Return Nothing
+            If mvarSheet.DAXTable Is Nothing Then Return Nothing
 
-            ' The current object must be a DAXTable, otherwise CType throws.
-            Return CType(mvarSheet.CurrentObject, Cydalio.Win.OLAP.DAXTable)
+            ' The sheet's table of that kind (005 CVReportSheet.DAXTable).
+            Return CType(mvarSheet.DAXTable, Cydalio.Win.OLAP.DAXTable)
         End Get
     End Property
 End Class

@@ -31,11 +31,11 @@ Partial Public Class PowerWindow
             Dim MyReportSheet As CVReportSheet
             Dim MySender As RankTrendTable
 
-            MyReportSheet = CType(SelectedReportSheet, CVReportSheet)
+            MyReportSheet = Me.CurrentSheet
             If MyReportSheet Is Nothing Then
                 MySender = Nothing
             Else
-                MySender = CType(MyReportSheet.PivotTable, RankTrendTable)
+                MySender = MyReportSheet.RankTrendTable
             End If
 
             Return MySender

@@ -103,9 +103,7 @@ Partial Public Class PowerWindow
 
     Public ReadOnly Property SegmentationControl() As SegmentationControl Implements ISegmentationControlEvents.SegmentationControl
         Get
-            ' Nothing passes through as Nothing, but an active window of another type makes CType
-            ' throw.
-            Dim ACt As CVReportSheet = CType(Me.ActiveWindow, CVReportSheet)
+            Dim ACt As CVReportSheet = Me.CurrentSheet
             If ACt Is Nothing Then Return Nothing
             Return ACt.SegmentationControl
         End Get
