@@ -44,51 +44,51 @@ Partial Public Class PowerWindow
                 ' When no vertical button is checked, seed the group from the style's current
                 ' LineAlignment, so an alignment change keeps the existing vertical position.
                 ' Near maps to Top, Center to Middle and Far to Bottom.
-                If Not (Me.tbtnRBATopAlign.Checked OrElse Me.tbtnRBAMiddleAlign.Checked OrElse Me.tbtnRBABottomAlign.Checked) Then
-                    Me.tbtnRBATopAlign.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Near)
-                    Me.tbtnRBAMiddleAlign.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Center)
-                    Me.tbtnRBABottomAlign.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Far)
+                If Not (Me.RTBTop.Checked OrElse Me.RTBMiddle.Checked OrElse Me.RTBBottom.Checked) Then
+                    Me.RTBTop.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Near)
+                    Me.RTBMiddle.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Center)
+                    Me.RTBBottom.Checked = (.StringFormat.LineAlignment = System.Drawing.StringAlignment.Far)
                 End If
 
                 ' The horizontal group is seeded the same way from StringFormat.Alignment:
                 ' Near maps to Left, Center to Center and Far to Right.
-                If Not (Me.tbtnRTBLeftAlign.Checked OrElse Me.tbtnRTBCenterAlign.Checked OrElse Me.tbtnRTBRightAlign.Checked) Then
-                    Me.tbtnRTBLeftAlign.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Near)
-                    Me.tbtnRTBCenterAlign.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Center)
-                    Me.tbtnRTBRightAlign.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Far)
+                If Not (Me.RTBNear.Checked OrElse Me.RTBCenter.Checked OrElse Me.RTBFar.Checked) Then
+                    Me.RTBNear.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Near)
+                    Me.RTBCenter.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Center)
+                    Me.RTBFar.Checked = (.StringFormat.Alignment = System.Drawing.StringAlignment.Far)
                 End If
 
                 ' Combine one vertical and one horizontal choice into a single TextAlignEnum;
                 ' for example, Middle plus Right gives RightCenter. If several buttons in a
                 ' group are checked, Top wins over Middle over Bottom, and Left wins over
                 ' Center over Right.
-                If Me.tbtnRBATopAlign.Checked Then
+                If Me.RTBTop.Checked Then
 
-                    If Me.tbtnRTBLeftAlign.Checked Then
+                    If Me.RTBNear.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftTop
-                    ElseIf Me.tbtnRTBCenterAlign.Checked Then
+                    ElseIf Me.RTBCenter.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterTop
-                    ElseIf Me.tbtnRTBRightAlign.Checked Then
+                    ElseIf Me.RTBFar.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightTop
                     End If
 
-                ElseIf Me.tbtnRBAMiddleAlign.Checked Then
+                ElseIf Me.RTBMiddle.Checked Then
 
-                    If Me.tbtnRTBLeftAlign.Checked Then
+                    If Me.RTBNear.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
-                    ElseIf Me.tbtnRTBCenterAlign.Checked Then
+                    ElseIf Me.RTBCenter.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-                    ElseIf Me.tbtnRTBRightAlign.Checked Then
+                    ElseIf Me.RTBFar.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
                     End If
 
-                ElseIf Me.tbtnRBABottomAlign.Checked Then
+                ElseIf Me.RTBBottom.Checked Then
 
-                    If Me.tbtnRTBLeftAlign.Checked Then
+                    If Me.RTBNear.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftBottom
-                    ElseIf Me.tbtnRTBCenterAlign.Checked Then
+                    ElseIf Me.RTBCenter.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterBottom
-                    ElseIf Me.tbtnRTBRightAlign.Checked Then
+                    ElseIf Me.RTBFar.Checked Then
                         .TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightBottom
                     End If
 

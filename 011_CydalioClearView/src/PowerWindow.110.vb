@@ -72,8 +72,8 @@ Partial Public Class PowerWindow
         ' only once.
         If mvarIsShown Then Exit Sub
         mvarIsShown = True
-        If Me.tbsClearView.Tabs.Count > 0 Then
-            For Each tbp As C1.Win.C1Command.C1DockingTabPage In Me.tbsClearView.Tabs
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each tbp As C1.Win.C1Command.C1DockingTabPage In Me.DockingTabFill.TabPages
                 ' Tab pages that do not implement IBaseDocument are skipped, and only the
                 ' pages that do are cast.
                 Dim objInterface As System.Type = tbp.GetType.GetInterface(GetType(IBaseDocument).Name)
@@ -90,27 +90,21 @@ Partial Public Class PowerWindow
     Private Sub OnHistoryClick(ByVal MySender As Object, ByVal e As System.EventArgs)
         If MySender Is Nothing Then Exit Sub
         Dim objQueryHistory As IQueryHistory = Nothing
-        ' The order of priority is the task bar window, then the rank-trend analysis, then the
-        ' data query. SetHistoryIcons uses the same order, so the buttons move the same
-        ' history whose state enabled them.
+        ' The history moved is the current segmentation's, the query that keeps one.
         Select Case True
-            Case Me.TaskBarWindow IsNot Nothing
-                objQueryHistory = Me.TaskBarWindow
-            Case Me.CurrentRankTrendAnalysis IsNot Nothing
-                objQueryHistory = Me.CurrentRankTrendAnalysis
-            Case Me.CurrentDataQuery IsNot Nothing
-                objQueryHistory = Me.CurrentDataQuery
+            Case Me.SegmentationControl IsNot Nothing
+                objQueryHistory = Me.SegmentationControl
         End Select
         If objQueryHistory Is Nothing Then Exit Sub
 
         Select Case True
-            Case MySender Is cmdHistoryPrevious
+            Case MySender Is RBHistoryPrevious
                 Call objQueryHistory.MovePrevious()
-            Case MySender Is cmdHistoryNext
+            Case MySender Is RBHistoryNext
                 Call objQueryHistory.MoveNext()
-            Case MySender Is cmdHistoryFirst
+            Case MySender Is RBHistoryFirst
                 Call objQueryHistory.MoveFirst()
-            Case MySender Is cmdHistoryLast
+            Case MySender Is RBHistoryLast
                 Call objQueryHistory.MoveLast()
             ' This is a fallback for ribbon buttons other than the four commands. Such a
             ' button is matched by its caption. GetType() Is compares the exact type, so a
@@ -118,13 +112,13 @@ Partial Public Class PowerWindow
             Case Else
                 If MySender.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
                     Select Case CType(MySender, C1.Win.C1Ribbon.RibbonButton).Text
-                        Case cmdHistoryPrevious.Text
+                        Case RBHistoryPrevious.Text
                             Call objQueryHistory.MovePrevious()
-                        Case cmdHistoryNext.Text
+                        Case RBHistoryNext.Text
                             Call objQueryHistory.MoveNext()
-                        Case cmdHistoryFirst.Text
+                        Case RBHistoryFirst.Text
                             Call objQueryHistory.MoveFirst()
-                        Case cmdHistoryLast.Text
+                        Case RBHistoryLast.Text
                             Call objQueryHistory.MoveLast()
                     End Select
                 End If
@@ -161,7 +155,7 @@ Partial Public Class PowerWindow
         End If
         ' Refresh repaints at once, so the message and progress show even while the UI thread
         ' stays busy with the work that follows.
-        Me.SBPanelStatus.Invalidate()
+        Me.Update()
     End Sub
 
 #End Region

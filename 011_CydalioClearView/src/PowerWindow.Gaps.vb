@@ -109,4 +109,30 @@ Partial Public Class PowerWindow
             Next
         End Set
     End Property
+
+    ''' <summary>
+    ''' The style of the current table's selected cell; Nothing without a table or selection.
+    ''' </summary>
+    Private Function GetSelectedStyle() As C1.Win.C1FlexGrid.CellStyle
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing OrElse MyTable.Row < 0 OrElse MyTable.Col < 0 Then Return Nothing
+        Return MyTable.GetCellStyle(MyTable.Row, MyTable.Col)
+    End Function
+
+    ''' <summary>
+    ''' The edited style goes back to the selected cell of the current table.
+    ''' </summary>
+    Private Sub ApplyStyleIfNeeded(ByVal MyStyle As C1.Win.C1FlexGrid.CellStyle)
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyStyle Is Nothing OrElse MyTable Is Nothing OrElse MyTable.Row < 0 OrElse MyTable.Col < 0 Then Exit Sub
+        MyTable.SetCellStyle(MyTable.Row, MyTable.Col, MyStyle)
+        MyTable.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' A document shown in the window runs its reports.
+    ''' </summary>
+    Private Sub OnShowAnalytics(ByVal MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument)
+        If TypeOf MyDocument Is Cydalio.Win.OLAP.Source.CVMultiReport Then CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).Execute()
+    End Sub
 End Class
