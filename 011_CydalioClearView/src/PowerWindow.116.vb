@@ -37,58 +37,6 @@ Partial Public Class PowerWindow
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 
 
-    Private Sub DockingTabFill_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-        Dim ABaseDocument As IBaseDocument
-        Dim DoCheckStartCube, IsDocument As Boolean
-
-        ABaseDocument = ActivePowerDcoument
-        ' Nothing is updated while the application is closing, so tabs switched during shutdown
-        ' leave the title and ribbon as they are.
-        If Not IsApplicationClosing Then
-            If DoDocking.FillControl IsNot Nothing Then
-                If ABaseDocument Is Nothing Then
-                    RibbonWindowText = "Clear View"
-                Else
-                    If ABaseDocument.Caption IsNot Nothing Then
-                        RibbonWindowText = "Clear View - " & ABaseDocument.Caption
-                    Else
-                        RibbonWindowText = "Clear View"
-                    End If
-                End If
-                ' The start page counts as no document even when ActivePowerDcoument returned one.
-                ' The title set above still uses that document's caption.
-                If TypeOf (DoDocking.FillControl) Is DockStartPage Then
-                    ABaseDocument = Nothing
-                    IsDocument = False
-                Else
-                    ' A document with IsDocumentChanged set is treated as not a document, so the
-                    ' ribbon shows the start state instead of being refreshed.
-                    IsDocument = Not IsDocumentChanged
-                End If
-                If ABaseDocument Is Nothing Or Not IsDocument Then
-                    ConditionalRibbonTab.Visible = True
-                    DoCheckStartCube = True
-                Else
-                    ' FillControl is known to be non-Nothing in this branch, so this yields False
-                    ' and an unchanged document gets UpdateRibbonState instead of ShowGraph.
-                    DoCheckStartCube = DoDocking.FillControl Is Nothing
-                End If
-            Else
-                ' With no fill control, IsDocument stays False, so only ShowGraph can run.
-                DoCheckStartCube = True
-            End If
-            ' ShowGraph runs only once DistributionRibbonTab exists. Otherwise a non-document
-            ' leaves the ribbon unchanged.
-            If DoCheckStartCube AndAlso DistributionRibbonTab IsNot Nothing Then
-                ShowGraph()
-            Else
-                If IsDocument Then
-                    UpdateRibbonState()
-                End If
-            End If
-        End If
-    End Sub
     Private Sub DockingTabFill_TabPageClosing(ByVal MySender As Object, ByVal e As C1.Win.C1Command.TabPageCancelEventArgs)
         Dim I As C1.Win.C1Command.C1DockingTabPage
         Dim ATabPageInterface As System.Type, DoSetDockingTabProperty As Boolean
@@ -97,7 +45,7 @@ Partial Public Class PowerWindow
 
         If Not DoSetDockingTabProperty Then
             ' For Dependency Document, when the Application is Clossing
-            ATabPageInterface = e.TabPage.GetType.GetInterface(Cydalio.Win.OLAP.Source.IBaseDocument.gvConstIBaseDocument)
+            ATabPageInterface = e.TabPage.GetType.GetInterface(GetType(Cydalio.Win.OLAP.Source.IBaseDocument).FullName)
 
         End If
         ' Pages that implement IBaseDocument keep their controls. Only the start page and pages
@@ -121,7 +69,7 @@ Partial Public Class PowerWindow
         If TabVisibleExists Then
             NoDocking = DockingTabRight.SelectedTab Is Nothing
             If NoDocking Then
-                SelectFirstTab(DockingTabRight)
+                ShowFirstVisibleTab(DockingTabRight)
             End If
         End If
     End Sub

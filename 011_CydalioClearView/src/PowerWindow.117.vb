@@ -51,19 +51,19 @@ Partial Class PowerWindow
 
     Private Sub DockingTabRight_TabPageClosed(ByVal MySender As Object, ByVal e As C1.Win.C1Command.TabPageEventArgs)
         If DockingTabRight.TabPages.Count > 0 Then
-            SplitContainer_Right.Panel2Collapsed = (DockingTabRight.TabPages.Count = 0)
+            CommandDockRight.Visible = Not (DockingTabRight.TabPages.Count = 0)
 
             Dim MyPage As C1DockingTabPage
             For Each MyPage In DockingTabRight.TabPages
                 ' Only the first visible page in collection order is selected; hidden pages are
                 ' skipped.
                 If MyPage.Visible = True Then
-                    DockingTab_Right.SelectedTab = MyPage
+                    DockingTabRight.SelectedTab = MyPage
                     Exit For
                 End If
             Next
         Else
-            SplitContainer_Right.Panel2Collapsed = True
+            CommandDockRight.Visible = False
         End If
     End Sub
 
@@ -71,7 +71,7 @@ Partial Class PowerWindow
         ' Hide the page before searching so that ShowFirstVisibleTab cannot pick the page being
         ' closed.
         e.TabPage.Visible = False
-        ShowFirstVisibleTab(DockingTab_Right)
+        ShowFirstVisibleTab(DockingTabRight)
         ' Cancelling the close keeps the page in Pages, so a hidden tab can be made visible again
         ' later.
         e.Cancel = True
@@ -79,7 +79,7 @@ Partial Class PowerWindow
 
     Private Sub ShowFirstVisibleTab(ByVal MyDockingTab As C1.Win.C1Command.C1DockingTab)
         If MyDockingTab.Pages.Count > 0 Then
-            SplitContainer_Right.Panel2Collapsed = False
+            CommandDockRight.Visible = True
 
             Dim MyPage As C1DockingTabPage
 
@@ -91,7 +91,7 @@ Partial Class PowerWindow
             Next
 
         Else
-            SplitContainer_Right.Panel2Collapsed = True
+            CommandDockRight.Visible = False
 
         End If
     End Sub

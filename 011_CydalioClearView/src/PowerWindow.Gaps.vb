@@ -135,4 +135,46 @@ Partial Public Class PowerWindow
     Private Sub OnShowAnalytics(ByVal MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument)
         If TypeOf MyDocument Is Cydalio.Win.OLAP.Source.CVMultiReport Then CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).Execute()
     End Sub
+
+    ''' <summary>
+    ''' Another document chosen: the window's title names it, and the ribbon and status bar follow it.
+    ''' </summary>
+    Private Sub DockingTabFill_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+        If Me.DockingTabFill.SelectedTab Is Nothing Then
+            Me.Text = "PowerPanels"
+        Else
+            Me.Text = "PowerPanels - " & Me.DockingTabFill.SelectedTab.Text
+        End If
+        Me.InitialiseRibbon()
+        Me.SetStatusBarMenus()
+    End Sub
+
+    ''' <summary>
+    ''' A segmentation chosen again: the segmentation explorer lists only it, and the current
+    ''' segmentation view resets when it is its measure's own segmentation.
+    ''' </summary>
+    Public Sub OnResetSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnResetSegmentation
+        If MySegmentation Is Nothing Then Exit Sub
+        Me.SegmentationExplorer.ActiveSegmentations.Clear()
+        Me.SegmentationExplorer.FilterSegmentations.Clear()
+        Me.SegmentationExplorer.HighlightSegmentations.Clear()
+        Me.SegmentationExplorer.ActiveSegmentations.Add(MySegmentation)
+        Me.SegmentationExplorer.FilterSegmentations.Add(MySegmentation)
+        Me.SegmentationExplorer.HighlightSegmentations.Add(MySegmentation)
+        If MySegmentation.PivotMeasure Is Nothing OrElse Me.SegmentationControl Is Nothing Then Exit Sub
+        If MySegmentation.PivotMeasure.IsSegmentationDefined AndAlso MySegmentation.PivotMeasure.Segmentation.Name.Equals(MySegmentation.Name) Then
+            Me.SegmentationControl.ResetSegmentation(MySegmentation)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The current segmentation view runs the segmentation, which the explorer then lists.
+    ''' </summary>
+    Public Sub OnRunSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnRunSegmentation
+        If Me.SegmentationControl Is Nothing Then Exit Sub
+        Me.SegmentationControl.RunSegmentation(MySegmentation)
+        Me.SegmentationExplorer.ActiveSegmentations.Add(MySegmentation)
+        Me.SegmentationExplorer.FilterSegmentations.Add(MySegmentation)
+        Me.SegmentationExplorer.HighlightSegmentations.Add(MySegmentation)
+    End Sub
 End Class
