@@ -21,15 +21,13 @@ Partial Public Class PowerWindow
         Dim MyMDXDesigner As PowerMDXDesigner
         Dim MyPowerPanel As IPowerPanel
 
-        ' CType throws if MyPanel holds something other than a PivotTable, so this check only
-        ' stops an unset panel.
-        MyPivotTable = CType(MyPanel, PivotTable)
+        MyPivotTable = Me.PivotTable
         If MyPivotTable Is Nothing Then Exit Sub
-        MyPowerPanel = CType(Me.CurrentObject, IPowerPanel)
-        MyMDXDesigner = New PowerMDXDesigner(MyPowerPanel, CType(MyPivotTable.CurrentDataSource, DataSource))
+        MyPowerPanel = mvarCaller
+        MyMDXDesigner = New PowerMDXDesigner(MyPowerPanel, CType(MyPivotTable.QueryDataSource, DataSource))
         Try
             MyMDXDesigner.InitialisePivotTable(MyPivotTable)
-            If ShowDialog(MyMDXDesigner, Me) = System.Windows.Forms.DialogResult.OK Then
+            If MyMDXDesigner.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 MyPivotTable.SetDataSource(MyMDXDesigner.GetPivotGraphSeries)
             End If
         Finally
@@ -128,7 +126,7 @@ Partial Public Class PowerWindow
                 Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
                 If clsReportSheet Is Nothing Then Exit Sub
 
-                Dim clsPanelHeader As SmartPanel = GetCurrentPanelHeader()
+                Dim clsPanelHeader As SmartPanel = Me.CurrentPanel
                 If clsPanelHeader Is Nothing Then Exit Sub
                 ' Content is only inserted into an empty panel. A panel that already holds a
                 ' control is left as it is.
@@ -162,7 +160,7 @@ Partial Public Class PowerWindow
                 Dim clsReportSheet As CVReportSheet = Me.CurrentSheet
                 If clsReportSheet Is Nothing Then Exit Sub
 
-                Dim clsPanelHeader As SmartPanel = GetCurrentPanelHeader()
+                Dim clsPanelHeader As SmartPanel = Me.CurrentPanel
                 If clsPanelHeader Is Nothing Then Exit Sub
                 If clsPanelHeader.Controls.Count > 0 Then Exit Sub
 
@@ -184,18 +182,18 @@ Partial Public Class PowerWindow
         Dim clsReportSheet As CVReportSheet
         Dim objMultiReport As CVMultiReport
 
-        clsPanelHeader = GetCurrentPanelHeader()
+        clsPanelHeader = Me.CurrentPanel
         clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.CurrentMultiReport, CVMultiReport)
+        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count <= 0 Then Exit Sub
 
-        clsReportSheet.ClearPanelHeader(clsPanelHeader, True)
+        clsReportSheet.ClearPanel(clsPanelHeader, True)
 
     End Sub
 
@@ -205,13 +203,13 @@ Partial Public Class PowerWindow
         Dim clsReportSheet As CVReportSheet
         Dim objMultiReport As CVMultiReport
 
-        clsPanelHeader = GetCurrentPanelHeader()
+        clsPanelHeader = Me.CurrentPanel
         clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.CurrentMultiReport, CVMultiReport)
+        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count = 0 Then Exit Sub
@@ -231,13 +229,13 @@ Partial Public Class PowerWindow
         Dim clsReportSheet As CVReportSheet
         Dim objMultiReport As CVMultiReport
 
-        clsPanelHeader = GetCurrentPanelHeader()
+        clsPanelHeader = Me.CurrentPanel
         clsReportSheet = Me.CurrentSheet
 
         If clsPanelHeader Is Nothing Then Exit Sub
         If clsReportSheet Is Nothing Then Exit Sub
 
-        objMultiReport = CType(clsReportSheet.CurrentMultiReport, CVMultiReport)
+        objMultiReport = CType(clsReportSheet.OwnerDocument, CVMultiReport)
         If objMultiReport Is Nothing Then Exit Sub
 
         If clsPanelHeader.Controls.Count = 0 Then Exit Sub
