@@ -94,7 +94,7 @@ Namespace C1.Win.C1InputPanel
         Protected Sub New(c As Control)
             Control = c
             c.Tag = Me
-            c.Margin = New Padding(3)
+            c.Margin = New Padding(3, 1, 3, 1)
             AddHandler c.Click, Sub(s, e) OnClick(e)
             AddHandler c.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
             AddHandler c.KeyDown, Sub(s, e) RaiseEvent KeyDown(Me, e)
