@@ -44,12 +44,10 @@ Partial Public Class PowerWindow
 
 	Private Sub RGGraph3DSettings_DialogLauncherClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 		If MySender Is Nothing Then Exit Sub
-		' CType throws if the current pivot table is not a PivotGraph3D, so this handler assumes a
-		' 3D graph is active; only a missing table reaches the check below.
-		Dim MyPivotGraph3D As PivotGraph3D = CType(Me.PivotTable, PivotGraph3D)
+		Dim MyPivotGraph3D As PivotGraph3D = Me.PivotGraph3D
 		If MyPivotGraph3D Is Nothing Then Exit Sub
 		If Not Graph3DStylesExplorer.Visible Then Graph3DStylesExplorer.Visible = True
-		Panels.SelectExplorer(Graph3DStylesExplorer)
+		Me.DockingTabLeft.SelectedTab = Graph3DStylesExplorer
 		' Styles load for the whole chart, not a single element.
 		Graph3DStylesExplorer.InitialiseStyles(MyPivotGraph3D, PivotGraphSelectedStyleEnum.Chart)
 	End Sub

@@ -44,7 +44,7 @@ Partial Public Class PowerWindow
         If MyReportSheet Is Nothing Then
             Return
         End If
-        MyReport = MyReportSheet.MultiReport
+        MyReport = MyReportSheet.OwnerDocument
         If MyReport Is Nothing Then
             Return
         End If

@@ -65,15 +65,13 @@ Partial Public Class PowerWindow
     ''' Handler for the swap-axis ribbon command, applied to the pivot table in the current view.
     ''' </summary>
     Private Sub OnRBSwapAxis(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' CType needs the current object to be a PivotTable or Nothing; any other type throws here
-        ' instead of reaching the check below.
-        Dim objPivotTable As PivotTable = CType(CurrentObject, PivotTable)
+        Dim objPivotTable As PivotTable = Me.PivotTable
 
         If objPivotTable Is Nothing Then
             Exit Sub
         End If
 
-        objPivotTable.PivotOperation(PivotTableOperations.SwapAxis)
+        objPivotTable.DoThisOperation(PivotTableOperations.ChangeAxis, Nothing)
     End Sub
 
 #End Region
