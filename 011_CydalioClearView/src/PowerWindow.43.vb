@@ -56,15 +56,11 @@ Partial Public Class PowerWindow
             Me.DockingTabRight.SelectedTab = Me.GraphStylesExplorer
         End If
 
-        ' Chart area, plot area and legend map to style tabs 0, 1 and 2. Any other sender
-        ' keeps the tab that was already selected.
+        ' The chart area group opens style tab 0 (this window's ribbon has no plot area or legend
+        ' group).
         Select Case True
             Case MySender Is Me.RGGraphChartArea
-                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 0
-            Case MySender Is Me.RGGraphPlotArea
-                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 1
-            Case MySender Is Me.RGGraphLegend
-                Me.GraphStylesExplorer.StylesTab.SelectedIndex = 2
+                Me.GraphStylesExplorer.TabMain.SelectedIndex = 0
         End Select
 
         ' The styles always initialise with the Chart selection, whichever tab was chosen.

@@ -177,4 +177,20 @@ Partial Public Class PowerWindow
         Me.SegmentationExplorer.FilterSegmentations.Add(MySegmentation)
         Me.SegmentationExplorer.HighlightSegmentations.Add(MySegmentation)
     End Sub
+
+    Private mvarGraphStylesExplorer As GraphStylesExplorer
+
+    ''' <summary>
+    ''' The graph styles explorer of the right dock, made for the main window on first use.
+    ''' </summary>
+    Public ReadOnly Property GraphStylesExplorer() As GraphStylesExplorer
+        Get
+            If mvarGraphStylesExplorer Is Nothing Then
+                mvarGraphStylesExplorer = New GraphStylesExplorer(mvarCaller)
+                mvarGraphStylesExplorer.Text = "Graph Styles"
+                Me.DockingTabRight.TabPages.Add(mvarGraphStylesExplorer)
+            End If
+            Return mvarGraphStylesExplorer
+        End Get
+    End Property
 End Class
