@@ -60,7 +60,7 @@ Partial Public Class PowerWindow
         ' group).
         Select Case True
             Case MySender Is Me.RGGraphChartArea
-                Me.GraphStylesExplorer.TabMain.SelectedIndex = 0
+                Me.GraphStylesExplorer.TabMain.SelectedPageIndex = 0
         End Select
 
         ' The styles always initialise with the Chart selection, whichever tab was chosen.
