@@ -250,8 +250,6 @@ Partial Public Class PowerWindow
         Me.mvarFilterExplorer.Name = "Filters"
         Me.mvarFilterExplorer.Text = "Filters"
         Me.DockingTabRight.TabPages.Add(Me.mvarFilterExplorer)
-        ' The viewer is bound only here, on first access.
-        Me.mvarFilterExplorer.Viewer = Me.FilterViewer
         Me.mvarFilterExplorer.Visible = False
       End If
       Return Me.mvarFilterExplorer
@@ -269,8 +267,6 @@ Partial Public Class PowerWindow
         Me.mvarConditionalExplorer.Name = "Conditional"
         Me.mvarConditionalExplorer.Text = "Conditional"
         Me.DockingTabRight.TabPages.Add(Me.mvarConditionalExplorer)
-        ' The viewer is bound only here, on first access.
-        Me.mvarConditionalExplorer.Viewer = Me.ConditionalViewer
         Me.mvarConditionalExplorer.Visible = False
       End If
       Return Me.mvarConditionalExplorer

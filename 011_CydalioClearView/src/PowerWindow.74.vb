@@ -1,3 +1,4 @@
+' Left out (README): ribbon handlers written for another window design (DoActivePivotTable, DoHideAllPanels, DoFilterExplorer/DoCubeExplorer, RBMerge, App, FormPivotCreateDataSource, PivotTable.DroppedDataSource: names no part holds); their plain versions are in PowerWindow.Gaps.vb.
 Imports System.Data.SqlClient
 Imports System.Drawing.Bitmap
 Imports System.Drawing.Image

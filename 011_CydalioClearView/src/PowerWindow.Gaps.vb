@@ -193,4 +193,56 @@ Partial Public Class PowerWindow
             Return mvarGraphStylesExplorer
         End Get
     End Property
+
+    ''' <summary>
+    ''' The current table's data source is edited in the connection dialog; the table then queries
+    ''' the data source the dialog gives back.
+    ''' </summary>
+    Private Sub OnChangeDataSource(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing OrElse MyTable.QueryDataSource Is Nothing Then Exit Sub
+        Dim MyDataSource As Cydalio.Solutions.DataSource = MyTable.QueryDataSource
+        Using MyDialog As New Cydalio.Win.Connection.DialogCubeConnection(MyDataSource, Me.ImageList16, Me.ColorSchema)
+            MyDialog.ShowDialog(Me)
+            If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then MyTable.ChangeDataSource(MyDialog.DataSource)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The current table's query is edited in the MDX designer; on OK the table queries the
+    ''' designer's data source again.
+    ''' </summary>
+    Private Sub OnRBMDXBuilder(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing OrElse MyTable.QueryDataSource Is Nothing Then Exit Sub
+        Using MyDesigner As New PowerMDXDesigner(mvarCaller, MyTable.QueryDataSource)
+            MyDesigner.InitialisePivotTable(MyTable)
+            If MyDesigner.ShowDialog(Me) = DialogResult.OK AndAlso MyDesigner.DataSource IsNot Nothing Then MyTable.ChangeDataSource(MyDesigner.DataSource)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The filter explorer of the right dock shows the current table's filters.
+    ''' </summary>
+    Private Sub OnFilterExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing Then Exit Sub
+        Me.FilterExplorer.ClearAll()
+        Me.FilterExplorer.AddPivotFilterSource(MyTable)
+        Me.FilterExplorer.Visible = True
+        Me.DockingTabRight.SelectedTab = Me.FilterExplorer
+    End Sub
+
+    ''' <summary>
+    ''' The cube explorer of the right dock shows the current table's cube.
+    ''' </summary>
+    Private Sub OnCubeExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing Then Exit Sub
+        Me.SetPanelProgress("Populating the cube explorer...", True)
+        Me.CubeObjectsExplorer.IntializeDataExplorer(MyTable, False)
+        Me.CubeObjectsExplorer.Visible = True
+        Me.DockingTabRight.SelectedTab = Me.CubeObjectsExplorer
+        Me.SetPanelProgress("", False)
+    End Sub
 End Class
