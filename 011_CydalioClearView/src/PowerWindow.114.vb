@@ -98,41 +98,6 @@ Partial Public Class PowerWindow
 
 #Region " Method - RBChangeDataSource_Click "
 
-  ''' <summary>
-  ''' Does nothing unless the form already has a data source with user credentials to offer to the
-  ''' dialog.
-  ''' </summary>
-  Private Sub RBChangeDataSource_Click(ByVal sender As System.Object,
-                                       ByVal e As System.EventArgs)
-    If Me.FormDataSource Is Nothing Then
-      Exit Sub
-    End If
-    If Me.FormDataSource.DataSource Is Nothing Then
-      Exit Sub
-    End If
-    If Me.FormDataSource.DataSource.UserCredentials Is Nothing Then
-      Exit Sub
-    End If
-    Dim ds As Cydalio.Solutions.DataSource = Nothing
-    ' The dialog is disposed on leaving the Using block, so its chosen source is copied out
-    ' first.
-    Using frm As New FormPivotChangeDataSource(CType(Me.Caller, IPowerPanel), DirectCast(Me.FormDataSource.DataSource, Cydalio.Solutions.DataSource))
-      frm.ShowDialog(Me)
-      ' A new source is taken only when the dialog reports a change; cancelling leaves ds as
-      ' Nothing.
-      If frm.IsChanged Then
-        ds = frm.DataSource
-      End If
-    End Using
-    If ds Is Nothing Then
-      Exit Sub
-    End If
-    ' A source without credentials is rejected and the current one is kept.
-    If ds.UserCredentials Is Nothing Then
-      Exit Sub
-    End If
-    Me.FormDataSource.DataSource = ds
-  End Sub
 
 #End Region
 

@@ -43,13 +43,13 @@ Partial Public Class PowerWindow
 
 		If MySolutionFile Is Nothing Then Exit Sub
 
-		If MySolutionFile.ReportType Is Nothing Then
+		If MySolutionFile.ReportSheetTypes Is Nothing Then
 			Exit Sub
 		End If
 
-		' Only a positive report type gets a tab; zero or below returns before anything is
+		' A report file with no sheets gets no tab; nothing is
 		' created.
-		If CInt(MySolutionFile.ReportType) <= 0 Then
+		If MySolutionFile.ReportSheetTypes.Count <= 0 Then
 			Exit Sub
 		End If
 
@@ -150,7 +150,7 @@ Partial Public Class PowerWindow
 			Exit Sub
 		End If
 
-		If String.IsNullOrEmpty(MyReport.Definition) Then
+		If String.IsNullOrEmpty(MyReport.Command) Then
 			Exit Sub
 		End If
 
@@ -158,7 +158,7 @@ Partial Public Class PowerWindow
 		' no message.
 		Try
 
-			Dim MySolutionFilename As String = Me.SolutionExplorer.SolutionManager.Solutions(0).Filename
+			Dim MySolutionFilename As String = mvarCaller.SolutionClient.Solutions(0).GetRepositoryReportFileName()
 			Dim MySolutionFile As Cydalio.Solutions.SolutionFile
 
 			If String.IsNullOrEmpty(MySolutionFilename) Then
@@ -169,29 +169,29 @@ Partial Public Class PowerWindow
 			' With no resolver, external entities and DTDs named in the stored XML are not fetched
 			' while loading.
 			MyReportDefinition.XmlResolver = Nothing
-			MyReportDefinition.LoadXml(MyReport.Definition)
-			' This overwrites the file at the first solution's filename. The lookup below relies
-			' on that same path as its key.
+			MyReportDefinition.LoadXml(MyReport.Command)
+			' This overwrites the first solution's repository report file; the lookup below reads
+			' that same file.
 			MyReportDefinition.Save(MySolutionFilename)
 
-			MySolutionFile = Me.SolutionExplorer.SolutionManager.Solutions(0).GetFromKey(MySolutionFilename)
+			MySolutionFile = mvarCaller.SolutionClient.Solutions(0).ExternalReports.GetQueryFile(MySolutionFilename)
 
 			If MySolutionFile Is Nothing Then
 				Exit Sub
 			End If
 
-			If MySolutionFile.ReportType Is Nothing Then
+			If MySolutionFile.ReportSheetTypes Is Nothing Then
 				Exit Sub
 			End If
 
-			If CInt(MySolutionFile.ReportType) <= 0 Then
+			If MySolutionFile.ReportSheetTypes.Count <= 0 Then
 				Exit Sub
 			End If
 
 			IsDocumentChanged = True
 
-			MySingleReport = New DockMultiReport(Me, CType(MySolutionFile.ReportType, Cydalio.Solutions.ReportSheetTypes))
-			MySingleReport.DocumentSource = Cydalio.Win.OLAP.Source.CVDocumentSourceEnum.Repository
+			MySingleReport = New DockMultiReport(Me, CType(MySolutionFile.ReportSheetTypes, Cydalio.Solutions.ReportSheetTypes))
+			MySingleReport.CVDocumentSource = Cydalio.Win.OLAP.Source.CVDocumentSourceEnum.Repository
 
 			' The repository name is preferred for the title, and the solution file name is used
 			' only when it is empty.

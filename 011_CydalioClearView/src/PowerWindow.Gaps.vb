@@ -245,4 +245,11 @@ Partial Public Class PowerWindow
         Me.DockingTabRight.SelectedTab = Me.CubeObjectsExplorer
         Me.SetPanelProgress("", False)
     End Sub
+
+    ''' <summary>
+    ''' The ribbon's Change Data Source button: the current table's data source is edited.
+    ''' </summary>
+    Private Sub RBChangeDataSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        OnChangeDataSource(sender, e)
+    End Sub
 End Class
