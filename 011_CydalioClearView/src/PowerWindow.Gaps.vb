@@ -252,4 +252,12 @@ Partial Public Class PowerWindow
     Private Sub RBChangeDataSource_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         OnChangeDataSource(sender, e)
     End Sub
+
+    ''' <summary>
+    ''' Another panel became current: the ribbon and status bar follow it.
+    ''' </summary>
+    Friend Sub OnPanelchanged(ByRef MySender As Cydalio.Win.Controls.SmartPanel) Implements ISmartPanel.OnPanelchanged
+        Me.InitialiseRibbon()
+        Me.SetStatusBarMenus()
+    End Sub
 End Class
