@@ -61,7 +61,7 @@ Partial Public Class PowerWindow
             Return res
         End If
 
-        If par.PanelID = ppcp Then
+        If par.PanelID = ppcp.PanelID Then
             Return res
         End If
 
@@ -76,7 +76,7 @@ Partial Public Class PowerWindow
             If Not ty1 Is Nothing AndAlso ty1.IsInterface Then
                 Dim par1 As IBaseDocument = elem
                 ' The first page holding the copied id ends the search.
-                If C1DockingTabPageByID(par1, ppcp.PanelID) Then
+                If par1.IsPanelPresent(ppcp.PanelID) Then
                     res = True
                     Return res
                 End If
@@ -119,7 +119,7 @@ Partial Public Class PowerWindow
             Return False
         End If
 
-        If par.PanelID = ppcp Then
+        If par.PanelID = ppcp.PanelID Then
             Return False
         End If
 
@@ -131,7 +131,7 @@ Partial Public Class PowerWindow
             Dim ty1 As Type = elem.GetType.GetInterface(GetType(IBaseDocument).ToString)
             If Not ty1 Is Nothing AndAlso ty1.IsInterface Then
                 Dim par1 As IBaseDocument = elem
-                If C1DockingTabPageByID(par1, ppcp.PanelID) Then
+                If par1.IsPanelPresent(ppcp.PanelID) Then
                     res = True
                     Return res
                 End If
@@ -155,7 +155,7 @@ Partial Public Class PowerWindow
                 Dim ty1 As Type = elem.GetType.GetInterface(GetType(IBaseDocument).ToString)
                 If Not ty1 Is Nothing AndAlso ty1.IsInterface Then
                     Dim par As IBaseDocument = elem
-                    If C1DockingTabPageByID(par, MyId) Then
+                    If par.IsPanelPresent(MyId) Then
                         res = par.GetPanelByID(MyId)
                         ' A page that matches the id but returns no panel does not stop the
                         ' search. Later pages are still tried.
@@ -205,27 +205,23 @@ Partial Public Class PowerWindow
 
         ' Members can be copied only from an active pivot table. Otherwise the earlier members
         ' copy is kept.
-        Dim obj As PivotTable = GetActiveRectangular()
+        Dim obj As PivotTable = Me.PivotTable
 
         If obj Is Nothing Then
             Exit Sub
         End If
 
-        Dim parser As ParserBuilder = obj.MainForm
+        Dim parser As ParserBuilder = obj.ParserBuilder
 
         If parser Is Nothing Then
             Exit Sub
         End If
 
-        ' The query is parsed before storing, so the copy reflects the query as it stands at
-        ' copy time.
-        parser.Parse(obj.MDXQuery)
-
         Me.rbCopyPanelMembers.Tag = New PPCopyPanel(par.PanelID, parser)
 
         Me.rbPastePanel.Enabled = (Not Me.rbCopyPanel.Tag Is Nothing) AndAlso IsCopyPanelPresent()
-        Me.rbPasteMembers.Enabled = (Not Me.rbCopyPanelMembers.Tag Is Nothing) AndAlso IsCopyPanelMembersPresent()
-        Me.rbPaste.Enabled = Me.rbPastePanel.Enabled OrElse Me.rbPasteMembers.Enabled
+        Me.RBPastePanelMembers.Enabled = (Not Me.rbCopyPanelMembers.Tag Is Nothing) AndAlso IsCopyPanelMembersPresent()
+        Me.RSBPaste.Enabled = Me.rbPastePanel.Enabled OrElse Me.RBPastePanelMembers.Enabled
 
     End Sub
 
