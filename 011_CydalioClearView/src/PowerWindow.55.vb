@@ -53,16 +53,16 @@ Partial Public Class PowerWindow
 
                 If clsReportSheet Is Nothing Then Exit Sub
                 Dim strWebUrl As String = ""
-                Dim winUrl As New PowerPanels.DialogWebPageURL(Me)
+                Dim winUrl As New DialogWebPageURL(Me.ColorSchema)
 
                 Try
-                    ' The dialog result is not used; GetURLOK alone decides whether to go on.
-                    ShowDialog(winUrl, Me)
+                    ' The dialog result is not used; DialogOk alone decides whether to go on.
+                    winUrl.ShowDialog(Me)
                     ' Exit Sub inside the Try still runs the Finally, so a cancelled dialog is
                     ' disposed too.
-                    If Not winUrl.GetURLOK Then Exit Sub
+                    If Not winUrl.DialogOk Then Exit Sub
                     ' The values must be read before the Finally disposes the dialog.
-                    strWebUrl = winUrl.GetFormEditUrl
+                    strWebUrl = winUrl.URL
                 Finally
                     If winUrl IsNot Nothing Then winUrl.Dispose()
                 End Try
@@ -85,13 +85,13 @@ Partial Public Class PowerWindow
                 If clsReportSheet Is Nothing Then Exit Sub
                 Dim strReportUrl As String = ""
                 Dim strReportName As String = ""
-                Dim winUrl As New PowerPanels.DialogReportPageURL(Me)
+                Dim winUrl As New DialogReportPageURL(Me.ColorSchema)
 
                 Try
-                    ShowDialog(winUrl, Me)
-                    If Not winUrl.GetURLOK Then Exit Sub
-                    strReportUrl = winUrl.GetFormEditUrl
-                    strReportName = winUrl.GetFormEditReportName
+                    winUrl.ShowDialog(Me)
+                    If Not winUrl.DialogOk Then Exit Sub
+                    strReportUrl = winUrl.ServerURL
+                    strReportName = winUrl.ReportPath
                 Finally
                     If winUrl IsNot Nothing Then winUrl.Dispose()
                 End Try
@@ -101,7 +101,7 @@ Partial Public Class PowerWindow
                 If String.IsNullOrEmpty(strReportUrl) Then Exit Sub
                 If String.IsNullOrEmpty(strReportName) Then Exit Sub
 
-                clsReportSheet.InsertReportDocument(strReportUrl, strReportName)
+                clsReportSheet.AddReportingServicesReport(strReportUrl, strReportName)
 
             Case MySender Is MenuRankQuadrantGraph
 
@@ -134,7 +134,7 @@ Partial Public Class PowerWindow
 
                 ' Tags of any other type are ignored without notice.
                 If objResult.GetType Is GetType(RankQuadrantGraphQuery) Then
-                    clsReportSheet.InsertPivotBoxDocument(CType(objResult, RankQuadrantGraphQuery))
+                    clsReportSheet.AddRankQuadrantGraph(CType(objResult, RankQuadrantGraphQuery))
                 End If
 
             ' Every other sender lands here, including ribbon buttons whose Tag carries a
@@ -165,7 +165,7 @@ Partial Public Class PowerWindow
                 If clsPanelHeader.Controls.Count > 0 Then Exit Sub
 
                 If objResult.GetType Is GetType(PivotGraphQuery) Then
-                    clsReportSheet.InsertPivotBoxDocument(CType(objResult, PivotGraphQuery))
+                    clsReportSheet.AddPivotGraph2d(CType(objResult, PivotGraphQuery))
                 End If
 
         End Select

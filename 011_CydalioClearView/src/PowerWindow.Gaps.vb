@@ -260,4 +260,11 @@ Partial Public Class PowerWindow
         Me.InitialiseRibbon()
         Me.SetStatusBarMenus()
     End Sub
+
+    ''' <summary>
+    ''' An error of a menu command is shown in a message box.
+    ''' </summary>
+    Private Sub NotifyErrors(ByVal MyException As Exception)
+        MessageBox.Show(MyException.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
 End Class
