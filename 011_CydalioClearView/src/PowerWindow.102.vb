@@ -3,10 +3,8 @@ Partial Public Class PowerWindow
 #Region " IPivotTableStyle implementation "
     Public ReadOnly Property IPivotTableStyle() As Cydalio.Win.OLAP.IPivotTableStyle
         Get
-            ' PivotField takes precedence over the active view. DirectCast throws
-            ' InvalidCastException if the object does not implement IPivotTableStyle.
-            If Me.PivotField IsNot Nothing Then Return DirectCast(Me.PivotField, Cydalio.Win.OLAP.IPivotTableStyle)
-            If Me.ActiveViewControl IsNot Nothing Then Return DirectCast(Me.ActiveViewControl, Cydalio.Win.OLAP.IPivotTableStyle)
+            ' The current table's style, when the table keeps one.
+            If TypeOf Me.PivotTable Is Cydalio.Win.OLAP.IPivotTableStyle Then Return DirectCast(CObj(Me.PivotTable), Cydalio.Win.OLAP.IPivotTableStyle)
             Return Nothing
         End Get
     End Property

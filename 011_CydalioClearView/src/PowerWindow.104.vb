@@ -22,7 +22,7 @@ Partial Public Class PowerWindow
         tempTableStyle = IPivotTableStyle
 
         If tempTableStyle IsNot Nothing Then
-            tempTableStyle.SetStyle(MyStyle)
+            tempTableStyle.OnPivotTableStyleChanged(MyStyle)
         End If
     End Sub
     Private Sub OnRCBFontNamesChanged(ByVal MySender As System.Object, ByVal e As System.EventArgs)
@@ -36,7 +36,7 @@ Partial Public Class PowerWindow
         End If
 
         Try
-            Dim ts As CellStyle = CType(PivotTableStyle, CellStyle)
+            Dim ts As CellStyle = GetSelectedStyle()
 
             If ts Is Nothing Then
                 Exit Sub
@@ -44,7 +44,7 @@ Partial Public Class PowerWindow
 
             ' CSng throws on size text that is not a number, and the catch below swallows it,
             ' leaving the style unchanged. The size is taken in points.
-            Dim myfnt As Font = New Font(StyleFontRibbonComboBox.Text, CSng(StyleFontSizeRibbonComboBox.Text), GraphicsUnit.Point)
+            Dim myfnt As Font = New Font(RCBFontNames.Text, CSng(RCBFontSize.Text), GraphicsUnit.Point)
             ts.Font = myfnt
             OnPivotTableStyleChanged(ts)
         Catch ex As Exception
@@ -61,7 +61,7 @@ Partial Public Class PowerWindow
         End If
 
         Try
-            Dim CurrentStyle As CellStyle = CType(PivotTableStyle, CellStyle)
+            Dim CurrentStyle As CellStyle = GetSelectedStyle()
             Dim CurrentFont As Font
 
             If CurrentStyle Is Nothing Then
@@ -71,11 +71,11 @@ Partial Public Class PowerWindow
             ' Only the first checked box, in the order bold, italic, underline, picks the style.
             ' With bold and italic both checked, the font comes out bold only.
             Select Case True
-                Case StyleBoldCheckBox.Checked
+                Case RBBold.Checked
                     CurrentFont = New Font(CurrentStyle.Font, FontStyle.Bold)
-                Case StyleItalicCheckBox.Checked
+                Case RBItalic.Checked
                     CurrentFont = New Font(CurrentStyle.Font, FontStyle.Italic)
-                Case StyleUnderlineCheckBox.Checked
+                Case RBUnderline.Checked
                     CurrentFont = New Font(CurrentStyle.Font, FontStyle.Underline)
                 Case Else
                     CurrentFont = New Font(CurrentStyle.Font, FontStyle.Regular)
