@@ -56,35 +56,6 @@ Partial Public Class PowerWindow
 #End Region
 
 #Region " Ribbon Menu "
-    ''' <summary>
-    ''' This opens the table options dialog for the current pivot. It exits quietly when there is no
-    ''' sender or no current pivot.
-    ''' </summary>
-    Private Sub RSBPivotOptions_Click(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim MyPivot As Cydalio.Win.OLAP.PivotTable
-        Dim MyFormTableOptions As Cydalio.Win.OLAP.Source.FormTableOptions
-        If MySender Is Nothing Then Exit Sub
-
-        ' The current report element must be a PivotTable or Nothing. Nothing exits quietly, but
-        ' CType on any other element type throws InvalidCastException.
-        MyPivot = CType(Me.CurrentReportElement, Cydalio.Win.OLAP.PivotTable)
-        If MyPivot Is Nothing Then Exit Sub
-
-        Dim DialogResult As Boolean = False
-        MyFormTableOptions = New Cydalio.Win.OLAP.Source.FormTableOptions(MyPivot, Me.MainWindow)
-        ' Finally disposes the dialog even when Prepare, PrepareRibbonBar or ShowChild throws.
-        ' CloseChild is reached only when ShowChild returns normally.
-        Try
-            MyFormTableOptions.Prepare()
-            MyFormTableOptions.PrepareRibbonBar(Me)
-            DialogResult = MyFormTableOptions.ShowChild()
-            MyFormTableOptions.CloseChild()
-        Finally
-            If MyFormTableOptions IsNot Nothing Then
-                MyFormTableOptions.Dispose()
-            End If
-        End Try
-    End Sub
 
 #End Region
 

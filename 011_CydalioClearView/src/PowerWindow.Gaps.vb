@@ -267,4 +267,16 @@ Partial Public Class PowerWindow
     Private Sub NotifyErrors(ByVal MyException As Exception)
         MessageBox.Show(MyException.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
+
+    ''' <summary>
+    ''' The current table's options in 006's table options dialog.
+    ''' </summary>
+    Private Sub RSBPivotOptions_Click(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyPivot As PivotTable = Me.PivotTable
+        If MySender Is Nothing OrElse MyPivot Is Nothing Then Exit Sub
+        Using MyForm As New Cydalio.Win.OLAP.Source.FormTableOptions(MyPivot, Me.ColorSchema)
+            MyForm.InitialiseControls()
+            MyForm.ShowDialog(Me)
+        End Using
+    End Sub
 End Class
