@@ -28,8 +28,8 @@ Partial Public Class PowerWindow
         Get
             Dim PT As Cydalio.Win.OLAP.PivotTable = Me.PivotTable
             If PT Is Nothing Then Return Nothing
-            If PT.PivotTableSource Is Nothing Then Return Nothing
-            If PT.PivotTableSource.FieldAxesCount <= 0 Then Return Nothing
+            If PT.PivotData Is Nothing Then Return Nothing
+            If PT.PivotData.PivotAxes.Count <= 0 Then Return Nothing
             If RSBDistributionSelected.Tag Is Nothing Then Return Nothing
             ' This is an exact type match, so a Tag of any other type, a subclass included,
             ' yields Nothing.

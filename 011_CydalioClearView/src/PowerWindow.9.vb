@@ -42,13 +42,13 @@ Partial Public Class PowerWindow
         Dim MyDistributionAnalysis As IDistributionAnalysis
         Dim MyPivotTable As PivotTable
 
-        MyDistributionAnalysis = CType(GetSegmentationControl(), IDistributionAnalysis)
-        If MyDistributionAnalysis.PivotMeasure Is Nothing Then Return
-        If MyDistributionAnalysis.Intervals.Count <= 0 Then Return
-        MyPivotTable = GetPivotTable()
+        MyDistributionAnalysis = Me.DistributionAnalysis
+        If MyDistributionAnalysis Is Nothing OrElse MyDistributionAnalysis.PivotMeasure Is Nothing Then Return
+        If MyDistributionAnalysis.LowSegments + MyDistributionAnalysis.HighSegments <= 0 Then Return
+        MyPivotTable = Me.PivotTable
         If MyPivotTable Is Nothing Then Return
         If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Return
-        MyPivotTable.HandlePivotTableOperation(PivotTableOperations.Distribution, MyDistributionAnalysis)
+        MyPivotTable.DoThisOperation(PivotTableOperations.Distribution_Run, MyDistributionAnalysis)
     End Sub
 
     Private Sub CreateGradientColors(ByRef MyColors As System.Drawing.Color(), _
