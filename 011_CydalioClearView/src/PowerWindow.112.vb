@@ -1,3 +1,4 @@
+' Left out (README): written for another window design (ExplorersDockingTab, ResetExplorers, ExplorerSettings: names no part holds); the plain version is in PowerWindow.Gaps.vb.
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.Controls.WinControls
 Imports C1.Win.C1Ribbon

@@ -279,4 +279,17 @@ Partial Public Class PowerWindow
             MyForm.ShowDialog(Me)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A shown cube explorer follows the current table, and hides without one.
+    ''' </summary>
+    Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
+        If Not Me.CubeObjectsExplorer.Visible Then Exit Sub
+        Dim MyTable As PivotTable = Me.PivotTable
+        If MyTable Is Nothing Then
+            Me.CubeObjectsExplorer.Visible = False
+        Else
+            Me.CubeObjectsExplorer.IntializeDataExplorer(MyTable, False)
+        End If
+    End Sub
 End Class
