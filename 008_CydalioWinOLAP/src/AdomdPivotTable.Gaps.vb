@@ -234,7 +234,7 @@ Partial Public Class AdomdPivotTable
         For MyAxis As Integer = 0 To Math.Min(mvarCellSet.Axes.Count, 2) - 1
             For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In mvarCellSet.Axes(MyAxis).Positions(If(MyAxis = 0, MyColumn, MyRow)).Members
                 If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then
-                    If String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name) Then Return True
+                    If String.Equals(MyMember.UniqueName, MyPivotMeasure.Name, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(MyMember.Caption, MyPivotMeasure.Name) OrElse String.Equals(MyMember.Name, MyPivotMeasure.Name) Then Return True
                     MyFound = True
                 End If
             Next

@@ -13,8 +13,7 @@ Public Class DistributionAnalysisTests
     Public Sub EachCellJoinsTheRangeHoldingItsValueAndTakesItsColour()
         Using MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Quarter].MEMBERS} ON ROWS FROM [Sales]")
             Dim MyTable As PivotTable = MySample.Table
-            Dim MyMeasure As New PivotMeasure()
-            MyMeasure.Name = "Sales Amount"
+            Dim MyMeasure As PivotMeasure = MyTable.PivotMeasures.Single()
             Dim MyAnalysis As New DistributionAnalysis(MyMeasure)
             Dim MyLow As New DistributionRange(), MyHigh As New DistributionRange()
             MyLow.Low = 0.0 : MyLow.High = 12000.0 : MyLow.BackColor = Color.SteelBlue
