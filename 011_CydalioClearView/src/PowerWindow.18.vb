@@ -59,7 +59,7 @@ Partial Public Class PowerWindow
         If MySender Is Nothing Then
             Exit Sub
         End If
-        Dim PivotGraph As Cydalio.Win.OLAP.PivotGraph = CType(Me.ActiveObject.GetChild("Graph"), Cydalio.Win.OLAP.PivotGraph)
+        Dim PivotGraph As Cydalio.Win.OLAP.PivotGraph = Me.PivotGraph
         If PivotGraph Is Nothing Then
             Exit Sub
 

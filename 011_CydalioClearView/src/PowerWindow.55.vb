@@ -28,7 +28,7 @@ Partial Public Class PowerWindow
         Try
             MyMDXDesigner.InitialisePivotTable(MyPivotTable)
             If MyMDXDesigner.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-                MyPivotTable.SetDataSource(MyMDXDesigner.GetPivotGraphSeries)
+                MyPivotTable.ChangeDataSource(MyMDXDesigner.DataSource)
             End If
         Finally
             ' Runs on OK, on cancel and when InitialisePivotTable throws, so the designer is

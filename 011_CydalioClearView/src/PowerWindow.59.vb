@@ -27,19 +27,19 @@ Partial Public Class PowerWindow
         Dim MySheet As CVReportSheet
         Dim MyFlag As Boolean
 
-        MyFlag = MenuMyGraphs.Tag Is Nothing
+        MyFlag = RSBPivotGraph2D.Tag Is Nothing
         If (MyFlag) Then Exit Sub
 
         ' This compares exact types, so an instance of a type derived from PivotGraphQuery is
         ' ignored here.
-        MyFlag = Not MenuMyGraphs.Tag.GetType() Is GetType(PivotGraphQuery)
+        MyFlag = Not RSBPivotGraph2D.Tag.GetType() Is GetType(PivotGraphQuery)
         If MyFlag Then Exit Sub
 
-        MySheet = DirectCast(LocalReportSheet, CVReportSheet)
+        MySheet = Me.CurrentSheet
         MyFlag = MySheet Is Nothing
         If MyFlag Then Exit Sub
 
-        MySheet.CopyQueryToPanel(DirectCast(MenuMyGraphs.Tag, PivotGraphQuery), True)
+        MySheet.AddPivotGraph2dMore(DirectCast(RSBPivotGraph2D.Tag, PivotGraphQuery), True)
 
     End Sub
 
