@@ -353,10 +353,6 @@ Partial Public Class SolutionSource
         Return DirectCast(control, Control).PointToClient(p)
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function Localize(ByVal source As Object, ByVal key As Object) As Object
-        Return DirectCast(source, SolutionSource).SetLocalization(DirectCast(key, String))
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Sub ShowSuperTooltip(ByVal tooltip As Object, ByVal text As Object, ByVal control As Object, ByVal location As Point, ByVal duration As Integer)

@@ -103,24 +103,6 @@ Partial Public Class SolutionSource
         NodeHitTest = Nothing
     End Function
 
-    Private Function SetLocalization(ByVal MyString As String) As String
-
-        ' Null or empty input returns String.Empty, not Nothing.
-        If String.IsNullOrEmpty(MyString) Then
-            SetLocalization = String.Empty
-        Else
-            ' Tokens are replaced in this order, so a value that itself contains a later token is
-            ' expanded too. For example, "Open @Solution" with the name Sales gives "Open Sales".
-            MyString = Replace(MyString, "@Solution", Property_SolutionName)
-            MyString = Replace(MyString, "@Location", Property_SolutionPath)
-            MyString = Replace(MyString, "@Server", Property_ServerName)
-            MyString = Replace(MyString, "@Database", Property_DefaultCatalog)
-            MyString = Replace(MyString, "@Cube", Property_DataSourceName)
-
-            SetLocalization = MyString
-        End If
-
-    End Function
 
     Private Sub SolutionSource_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
         Dim pos As Point

@@ -78,23 +78,23 @@ Partial Public Class SolutionSource
         ' use a fixed mid-grey background.
         Select Case mvarCaller.ColorSchema
             Case ColorSchemaEnum.Office2007Blue
-                Me.BackColor = Office2007Blue_BackColor
-                Me.ForeColor = Blue_ForeColor
+                Me.BackColor = SkinColorConstants.BackColor_Blue2007
+                Me.ForeColor = SkinColorConstants.Blue_Control_ForeColor
             Case ColorSchemaEnum.Office2007Silver
-                Me.ForeColor = Silver_ForeColor
-                Me.BackColor = Office2007Silver_BackColor
+                Me.ForeColor = SkinColorConstants.Silver_Control_ForeColor
+                Me.BackColor = SkinColorConstants.BackColor_Silver2007
             Case ColorSchemaEnum.Office2007Black
                 Me.BackColor = Color.FromArgb(128, 128, 128)
-                Me.ForeColor = Black_ForeColor
+                Me.ForeColor = SkinColorConstants.Black_Control_ForeColor
             Case ColorSchemaEnum.Office2010Blue
-                Me.ForeColor = Blue_ForeColor
-                Me.BackColor = Office2010Blue_BackColor
+                Me.ForeColor = SkinColorConstants.Blue_Control_ForeColor
+                Me.BackColor = SkinColorConstants.BackColor_Blue2010
             Case ColorSchemaEnum.Office2010Silver
-                Me.ForeColor = Silver_ForeColor
-                Me.BackColor = Office2010Silver_BackColor
+                Me.ForeColor = SkinColorConstants.Silver_Control_ForeColor
+                Me.BackColor = SkinColorConstants.BackColor_Silver2010
             Case ColorSchemaEnum.Office2010Black
                 Me.BackColor = Color.FromArgb(128, 128, 128)
-                Me.ForeColor = Black_ForeColor
+                Me.ForeColor = SkinColorConstants.Black_Control_ForeColor
         End Select
 
     End Sub
