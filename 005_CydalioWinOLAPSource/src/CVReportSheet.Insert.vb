@@ -7,8 +7,9 @@ Imports Cydalio.Win.Controls
 ''' the sheet's current panel: a pivot table of a parser builder or of pivot data, a segmentation,
 ''' a rank trend table, a SQL or DAX table, a report server's report or a web page. Each is made by
 ''' the factory that makes it elsewhere, added to the current panel and run there as the sheet
-''' runs a panel (Executing, Execute, Executed). No file held these members; the left-out
-''' DropItemOnCurrentPanel overloads did this work over another object model.
+''' runs a panel (Executing, Execute, Executed); Paste makes a copied table or panel again there.
+''' No file held these members; the left-out DropItemOnCurrentPanel overloads did this work over
+''' another object model.
 ''' </summary>
 Partial Public MustInherit Class CVReportSheet
 
@@ -62,6 +63,31 @@ Partial Public MustInherit Class CVReportSheet
             Me.ShowOnCurrentPanel(MyBrowser)
         End Set
     End Property
+
+    ' Paste (011's paste menus): a copied table's parser builder becomes a pivot table of that query
+    ' in the current panel, and a copied panel's query is made again there, as a drop on the panel
+    ' does (the left-out DropItemOnCurrentPanel(ParserBuilder/SmartPanel)).
+    Public Sub Paste(ByVal MyData As Object)
+        Select Case True
+            Case TypeOf MyData Is Cydalio.OlapParser.ParserBuilder
+                Me.AddOlapReport(CType(MyData, Cydalio.OlapParser.ParserBuilder))
+            Case TypeOf MyData Is SmartPanel AndAlso CType(MyData, SmartPanel).Controls.Count > 0
+                Dim MyContent As Control = CType(MyData, SmartPanel).Controls(0)
+                Select Case True
+                    Case TypeOf MyContent Is PivotTable
+                        Dim MyTable As PivotTable = CType(MyContent, PivotTable)
+                        If MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.ParserBuilder IsNot Nothing Then Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.ParserBuilder))
+                    Case TypeOf MyContent Is SQLTable
+                        Me.ShowOnCurrentPanel(SQLTable.CreateInstance(CType(MyContent, SQLTable)))
+                    Case TypeOf MyContent Is DAXTable
+                        Me.ShowOnCurrentPanel(AdomdDAXTable.CreateInstance(CType(MyContent, DAXTable)))
+                    Case TypeOf MyContent Is WebBrowserSource
+                        Me.ShowOnCurrentPanel(WebBrowserSource.CreateInstance(CType(MyContent, WebBrowserSource)))
+                    Case TypeOf MyContent Is ReportViewerSource
+                        Me.ShowOnCurrentPanel(ReportViewerSource.CreateInstance(CType(MyContent, ReportViewerSource)))
+                End Select
+        End Select
+    End Sub
 
     ' The data source whose cube a query is made on, among the document's data sources; else the
     ' data source of the sheet's pivot table.

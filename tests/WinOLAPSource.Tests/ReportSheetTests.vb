@@ -81,6 +81,25 @@ Public Class ReportSheetTests
         End Using
     End Sub
 
+    ' A panel copied from another sheet is pasted into the current panel as a new query of its own.
+    <Fact>
+    Public Sub APastedPanelIsMadeAgainInTheCurrentPanel()
+        Dim MySheetType As New ReportSheetType("Overview", Nothing)
+        MySheetType.ReportGroupTypes.Add(NewGroup("Top", "Links"))
+        Using MySheet As New PlainSheet(MySheetType), MyCopied As New SmartPanel()
+            MySheet.InitialiseControls()
+            Dim MySource As Cydalio.Win.OLAP.Source.ReportViewerSource = Cydalio.Win.OLAP.Source.ReportViewerSource.CreateInstance("http://localhost/ReportServer", "/Sales/Overview")
+            MyCopied.Controls.Add(MySource)
+
+            MySheet.Paste(MyCopied)
+
+            Dim MyViewer As Cydalio.Win.OLAP.Source.ReportViewerSource = Assert.IsType(Of Cydalio.Win.OLAP.Source.ReportViewerSource)(MySheet.CurrentPanel.Controls(0))
+            Assert.NotSame(MySource, MyViewer)
+            Assert.Equal("/Sales/Overview", MyViewer.Path)
+            Assert.Same(MySheet.CurrentPanel, MySheet.ExecutedPanel)
+        End Using
+    End Sub
+
     Private Shared Function NewGroup(ByVal MyName As String, ParamArray MyPanels As String()) As ReportGroupType
         Dim MyGroup As New ReportGroupType(MyName)
         For Each MyPanel In MyPanels
