@@ -66,7 +66,7 @@ Partial Public Class PowerWindow
         End If
 
 
-        PivotGraph.ResetSeries()
+        PivotGraph.SetStylesForGraph()
 
     End Sub
 
