@@ -73,7 +73,7 @@ Partial Public Class PowerWindow
                 ' rather than escaping the menu handler.
                 Try
                     Dim uriWebPage As New Uri(strWebUrl)
-                    clsReportSheet.InsertUrlDocument(uriWebPage)
+                    clsReportSheet.WebPageURL = uriWebPage
                 Catch ex As Exception
                     NotifyErrors(ex)
                 End Try
