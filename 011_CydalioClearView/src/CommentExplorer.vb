@@ -34,29 +34,6 @@ Partial Public Class CommentExplorer
         AddHandler Me.rtbComments.MouseUp, AddressOf Me.OnRTBCommentsMouseUp
     End Sub
 
-    ''' <summary>
-    ''' Sets the panel background from the caller's colour scheme. A scheme value not listed here
-    ''' leaves the current background unchanged.
-    ''' </summary>
-    Friend Sub InitialiseColorSchema()
-
-        ' mvarCaller must be set, so this only works after the constructor has stored the caller.
-        Select Case Me.mvarCaller.ColorSchema
-            Case ColorSchemaEnum.Original
-                Me.pnlComments.BackColor = SystemColors.Window
-            Case ColorSchemaEnum.Green
-                Me.pnlComments.BackColor = Color.Honeydew
-            Case ColorSchemaEnum.Pink
-                Me.pnlComments.BackColor = Color.LavenderBlush
-            Case ColorSchemaEnum.Blue
-                Me.pnlComments.BackColor = Color.AliceBlue
-            Case ColorSchemaEnum.Theme
-                Me.pnlComments.BackColor = Theme.TextBoxBackColor
-
-            Case ColorSchemaEnum.TRS
-                Me.pnlComments.BackColor = Color.WhiteSmoke
-        End Select
-    End Sub
 
     ''' <summary>
     ''' Loads each toolbar and menu icon from the assembly's embedded resources, using the

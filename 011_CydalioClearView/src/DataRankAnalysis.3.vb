@@ -1,3 +1,4 @@
+' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them), resting on names of another design.
 Imports Cydalio.Common.Constants
 Imports Cydalio.Common
 Imports Cydalio.Win.OLAP.Source

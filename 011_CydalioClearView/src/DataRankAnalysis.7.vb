@@ -26,12 +26,6 @@ Partial Public Class DataRankAnalysis
         Return DirectCast(list, List(Of ParserObject)).Count
     End Function
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Sub CallAddParserObject(ByVal control As Object, ByVal parserObj As Object)
-        ' Only a DataRankAnalysis control and a ParserObject are accepted. Other control or
-        ' object types throw.
-        DirectCast(control, DataRankAnalysis).AddParserObject(DirectCast(parserObj, ParserObject))
-    End Sub
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetLevelDepth(ByVal aLevel As Object) As Integer

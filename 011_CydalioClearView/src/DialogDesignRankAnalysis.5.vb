@@ -150,28 +150,6 @@ Partial Public Class DialogDesignRankAnalysis
 
 #Region "Private Methods"
 
-       Private Sub OnDimPropertyChanged(ByRef MySender As Cydalio.Win.OLAP.CubeObjectsSource, ByVal MyProperty As CubeObjectsSourceEnum, ByRef MyData As Object)
-           Select Case MyProperty
-               Case CubeObjectsSourceEnum.SelectItemsChanged
-                   ' Any selection change closes the dropdown of every selector, not only the
-                   ' sender's.
-                   Me.CubeObjectsSourceRankCalcField.DroppedDown = False
-                   Me.CubeObjectsSourceGroup.DroppedDown = False
-                   Me.CubeObjectsSourceID.DroppedDown = False
-                   Me.CubeObjectsSourceDateStart.DroppedDown = False
-                   Me.CubeObjectsSourceDateEnd.DroppedDown = False
-
-                   ' Only selectors in the filter area get a context menu and item-selected
-                   ' handling. Selectors in other areas stop here, after their dropdowns are
-                   ' closed.
-                   If Not MySender.DimensionArea = DimensionAreaEnum.Filter Then
-                       Exit Sub
-                   End If
-
-                   MySender.PrepareContextMenu(Me.ParserBuilder, MyData)
-                   Me.OnDimensionItemSelected(MySender, MyData)
-           End Select
-       End Sub
 
 #End Region
 

@@ -125,33 +125,6 @@ Partial Public Class Graph3DStyleSource
         End Get
     End Property
 
-    Public ReadOnly Property StyleName() As String
-        Get
-            Dim mvarSelectedItem As ComboItemStyle
-            Dim mvarSelectedObject As Object
-            Dim mvarBooleanValue As Boolean
-            mvarSelectedObject = cboSelectedArea.SelectedItem
-            mvarBooleanValue = mvarSelectedObject Is Nothing
-            If mvarBooleanValue = True Then
-                StyleName = String.Empty
-                Exit Property
-            End If
-            mvarBooleanValue = mvarSelectedObject.GetType IsNot GetType(ComboItemStyle)
-            If mvarBooleanValue = True Then
-                StyleName = String.Empty
-                Exit Property
-            End If
-            mvarSelectedItem = CType(mvarSelectedObject, ComboItemStyle)
-            mvarBooleanValue = mvarSelectedItem.Value Is Nothing
-            If mvarBooleanValue = True Then
-                StyleName = String.Empty
-                Exit Property
-            End If
-            ' Empty when nothing valid is selected or the item carries no style value, even if it
-            ' has a caption.
-            StyleName = DirectCast(mvarSelectedItem.Content, String)
-        End Get
-    End Property
 
     Public ReadOnly Property IsPlotAreaSelected() As Boolean
         Get

@@ -125,24 +125,5 @@ Partial Public Class PowerMDXDesigner
 
     End Sub
 
-    Private Sub OnMeClosing(ByVal MySender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-
-        Dim mvarIsMinimized As Boolean
-
-        Try
-            ' A minimized window is restored first, so setting Minimized below always changes the
-            ' window state.
-            mvarIsMinimized = (Me.WindowState = FormWindowState.Minimized)
-            If mvarIsMinimized Then
-                Me.WindowState = FormWindowState.Normal
-            End If
-            Me.WindowState = FormWindowState.Minimized
-            If Not Me.OlapReportBuilder Is Nothing Then
-                Me.OlapReportBuilder.Activate()
-            End If
-        Catch ex As Exception
-        End Try
-
-    End Sub
 
 End Class

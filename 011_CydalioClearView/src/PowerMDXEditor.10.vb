@@ -287,29 +287,6 @@ Partial Public Class PowerMDXEditor
 #Region " Private Methods - Close Form "
 
 #Region " OnMeClosing "
-    Private Sub OnMeClosing(ByVal MySender As Object, ByVal e As CancelEventArgs)
-        Dim mvarMinimize As Boolean
-
-        Try
-            mvarMinimize = (Me.WindowState = FormWindowState.Minimized)
-
-            If mvarMinimize Then
-                Me.WindowState = FormWindowState.Normal
-            End If
-
-            Me.WindowState = FormWindowState.Minimized
-
-            ' The variable is reused here to mean "a tree exists"; the tree is disposed only
-            ' when one is set.
-            mvarMinimize = Not (Me.CurrentMarketingTree Is Nothing)
-            If mvarMinimize Then
-                Me.CurrentMarketingTree.Dispose()
-            End If
-
-        Catch ex As Exception
-
-        End Try
-    End Sub
 
 #End Region
 

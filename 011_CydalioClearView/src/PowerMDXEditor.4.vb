@@ -19,22 +19,6 @@ Partial Public Class PowerMDXEditor
 
 #Region " Variables "
 
-    Public ReadOnly Property NamedSetSource() As DimOlapReport
-        Get
-            If InquiryArea Is Nothing Then
-                ' MeasureAreaSource and Cube are copied once, before Initialize, so they must be
-                ' set before the first access.
-                InquiryArea = New DimOlapReport(DimensionAreaEnum.MDX)
-                'Start OLAP Dimension
-                InquiryArea.DisplayMode = DimensionDisplayMode.Dimension
-                InquiryArea.Dock = DockStyle.Fill
-                InquiryArea.MeasureAreaSource = Me.MeasureAreaSource
-                InquiryArea.Cube = Me.Cube
-                InquiryArea.Initialize()
-            End If
-            Return CType(InquiryArea, DimOlapReport)
-        End Get
-    End Property
 
     Public ReadOnly Property PivotFunctionSource() As PivotFunctionSource
         Get

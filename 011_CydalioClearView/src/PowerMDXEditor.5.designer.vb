@@ -304,17 +304,11 @@ Partial Public Class PowerMDXEditor
     Return DirectCast(b, PowerMDXEditor).ParserBuilder
   End Function
 
-  Friend Shared Function CreatePivotTable(b As Object, c As Object, d As Object) As Object
-    Return Cydalio.Win.OLAP.Source.SourceHelper.GetPivotTable(DirectCast(b, Cydalio.Solutions.DataSource), DirectCast(c, Cydalio.Olap.Data.PivotData), DirectCast(d, Cydalio.OlapParser.ParserBuilder))
-  End Function
 
   Friend Shared Sub SetPivotTable(b As Object, c As Object)
     DirectCast(b, PowerMDXEditor).mvarPivotTable = DirectCast(c, Cydalio.Win.OLAP.PivotTable)
   End Sub
 
-  Friend Shared Function CreateDefaultPivotTable(b As Object) As Object
-    Return Cydalio.Win.OLAP.Source.SourceHelper.GetPivotTable(DirectCast(b, Cydalio.Solutions.DataSource))
-  End Function
 
   Friend Shared Function GetEditorColorSchema(b As Object) As Cydalio.Common.Constants.ColorSchemaEnum
     Return DirectCast(b, PowerMDXEditor).ColorSchema

@@ -1,3 +1,4 @@
+' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them), resting on names of another design.
 Partial Public Class PowerMDXEditor
 
     Inherits C1.Win.C1Ribbon.C1RibbonForm

@@ -51,55 +51,14 @@ Partial Public Class PowerMDXEditor
 
 #Region "EventHandlers"
 
-    Private Sub OnActiveTextAreaMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        ' Refreshing on mouse-up rather than mouse-down lets the status bar show the caret
-        ' after the click or selection has finished.
-        RefreshStatusBar()
-
-    End Sub
 
     Private Sub OnActiveTextAreaMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
     End Sub
 
 
-    Private Sub OnActiveTextAreaKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        ' Same reason on key-up: the keystroke has already been applied to the text.
-        RefreshStatusBar()
-
-    End Sub
 
     Private Sub OnActiveTextAreaKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-    End Sub
-    ''' <summary>
-    ''' Routes a cube-object browser event by its kind. Kinds not listed below are ignored.
-    ''' </summary>
-    Private Sub OnDimPropertyChanged(ByRef MySender As CubeObjectsSource, ByVal MyProperty As CubeObjectsSourceEnum, ByRef MyDataObject As Object)
-
-        Select Case MyProperty
-            Case CubeObjectsSourceEnum.ShowContextMenu
-                ' Needs no pivot table; the editor's ParserBuilder goes along with the clicked
-                ' object.
-                MySender.PrepareContextMenu(Me.ParserBuilder, MyDataObject)
-            Case CubeObjectsSourceEnum.Filter
-                ' With no pivot table attached, Filter, Row and Column requests are dropped
-                ' without notice; the same check guards each of the three cases.
-                If PivotTable IsNot Nothing Then
-                    PivotTable.DoDimensionSourceRequest(CubeObjectsSourceEnum.Filter, MyDataObject)
-                End If
-            Case CubeObjectsSourceEnum.Row
-                If PivotTable IsNot Nothing Then
-                    PivotTable.DoDimensionSourceRequest(CubeObjectsSourceEnum.Row, MyDataObject)
-                End If
-            Case CubeObjectsSourceEnum.Column
-                If PivotTable IsNot Nothing Then
-                    PivotTable.DoDimensionSourceRequest(CubeObjectsSourceEnum.Column, MyDataObject)
-                End If
-            Case CubeObjectsSourceEnum.AddItem
-                'SINCE 2013
-                AddItemToEditor(MyDataObject)
-        End Select
-
     End Sub
 
 #End Region

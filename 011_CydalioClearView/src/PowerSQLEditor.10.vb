@@ -49,11 +49,6 @@ Partial Public Class PowerSQLEditor
         DirectCast(editor, Global.ICSharpCode.TextEditor.TextEditorControl).Redo()
     End Sub
 
-    <MethodImpl(MethodImplOptions.NoInlining)>
-    Friend Shared Function ReplaceText(text As Object, oldValue As Object, newValue As Object) As Object
-        ' An empty or Nothing oldValue throws; a Nothing newValue removes every match.
-        Return DirectCast(text, String).Replace(DirectCast(oldValue, String), DirectCast(newValue, String))
-    End Function
 
     <MethodImpl(MethodImplOptions.NoInlining)>
     Friend Shared Function GetNumericBoxValue(numericBox As Object) As Decimal

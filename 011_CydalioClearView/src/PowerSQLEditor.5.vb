@@ -209,20 +209,6 @@ Partial Public Class PowerSQLEditor
     End Sub
 
 
-    Private Sub OnRBExecute(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim mySqlCommand As String, myDatabase As DBDatabase
-
-        If Me.RBDropDownDatabase.Tag Is Nothing Then Return
-        If Me.RBDropDownDatabase.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
-        mySqlCommand = Me.txtSQLCommand.SelectedText
-        If String.IsNullOrEmpty(mySqlCommand) Then Return
-        myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
-        ' The query runs in the background through SQLDB. When SQLDB is not set, the click
-        ' does nothing.
-        If Me.SQLDB IsNot Nothing Then
-            Me.SQLDB.StartAsync(myDatabase, mySqlCommand)
-        End If
-    End Sub
 
 #End Region
 

@@ -74,9 +74,6 @@ Partial Public Class PowerSegmentation
         DirectCast(control, SegmentationControl).SANodeSize = nodeSize
     End Sub
 
-    Friend Shared Function GetSuperTooltip(owner As Object) As Object
-        Return DirectCast(owner, ISuperToolTip).C1SuperTooltip
-    End Function
 
     Friend Shared Function GetShowToolTips(owner As Object) As Boolean
         Return DirectCast(owner, ISuperToolTip).ShowToolTips
@@ -86,17 +83,11 @@ Partial Public Class PowerSegmentation
         Return DirectCast(owner, ILicense).License
     End Function
 
-    Friend Shared Function GetImageList32(owner As Object) As Object
-        Return DirectCast(owner, IImageList).ImageList32
-    End Function
 
     Friend Shared Function GetImageList16(owner As Object) As Object
         Return DirectCast(owner, IImageList).ImageList16
     End Function
 
-    Friend Shared Function GetImageList24(owner As Object) As Object
-        Return DirectCast(owner, IImageList).ImageList24
-    End Function
 
     Friend Shared Function GetCubeObjectsText() As Object
         ' Each call reads the generated My.Resources accessor, so the text follows the

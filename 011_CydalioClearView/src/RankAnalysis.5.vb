@@ -58,11 +58,6 @@ Public Overridable Property ShowToolTips() As Boolean Implements ISuperToolTip.S
 
 #End Region
 #Region "IColorSchema"
-    <Browsable(False)> Public Overridable ReadOnly Property License() As Cydalio.Common.Constants.LicenseEnum
-        Get
-            Return m_Settings.License
-        End Get
-    End Property
 #End Region
 
     ''' <summary>
