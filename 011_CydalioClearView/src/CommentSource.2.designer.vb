@@ -1,8 +1,6 @@
 Partial Class CommentSource
     Inherits System.Windows.Forms.UserControl
 
-    Private components As System.ComponentModel.IContainer
-
     Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
     Protected Friend WithEvents PopupMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents RTBComments As Cydalio.ClearView.CPRichTextBox

@@ -47,72 +47,69 @@ Partial Public Class CommentSource
         ' Any schema value not listed here leaves the toolbar's BackColor as the designer set it.
         Select Case CType(Me.Caller.ColorSchema(), ColorSchemaEnum)
             Case ColorSchemaEnum.csNone
-                Me.tSComments.BackColor = SystemColors.Control
+                Me.MainMenu.BackColor = SystemColors.Control
             Case ColorSchemaEnum.csBlue
-                Me.tSComments.BackColor = Color.LightSteelBlue
+                Me.MainMenu.BackColor = Color.LightSteelBlue
             Case ColorSchemaEnum.csSilver
-                Me.tSComments.BackColor = Color.Silver
+                Me.MainMenu.BackColor = Color.Silver
             Case ColorSchemaEnum.csBlack
-                Me.tSComments.BackColor = Color.DimGray
+                Me.MainMenu.BackColor = Color.DimGray
             Case ColorSchemaEnum.csAzure
-                Me.tSComments.BackColor = Color.Azure
+                Me.MainMenu.BackColor = Color.Azure
             Case ColorSchemaEnum.csOlive
-                Me.tSComments.BackColor = Color.DarkKhaki
+                Me.MainMenu.BackColor = Color.DarkKhaki
         End Select
 
         ' Any failure in this block, such as a missing resource or image index, is swallowed.
         ' Every icon and menu item after the failing step is then left unset.
         Try
-            rBCut.Image = Me.Caller.ImageList16.Images(11)
-            rBCopy.Image = Me.Caller.ImageList16.Images(12)
-            rBPaste.Image = Me.Caller.ImageList16.Images(24)
 
             ResourceAssembly = Reflection.Assembly.GetExecutingAssembly()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Font.ico")
             ' The bitmap is taken from the icon before its resource stream is closed.
             MyIcon = New Icon(img)
-            rBFont.Image = MyIcon.ToBitmap()
+            TSButtonFont.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Color.ico")
             MyIcon = New Icon(img)
-            rBColor.Image = MyIcon.ToBitmap()
+            TSButtonColor.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.InsertImage.ico")
             MyIcon = New Icon(img)
-            rBInsertImage.Image = MyIcon.ToBitmap()
+            TSButtonInserImage.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Bold.ico")
             MyIcon = New Icon(img)
-            rBBold.Image = MyIcon.ToBitmap()
+            TSButtonBold.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Italic.ico")
             MyIcon = New Icon(img)
-            rBItalic.Image = MyIcon.ToBitmap()
+            TSButtonItalic.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Underline.ico")
             MyIcon = New Icon(img)
-            rBUnderline.Image = MyIcon.ToBitmap()
+            TSButtonUnderline.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Left.ico")
             MyIcon = New Icon(img)
-            rBLeft.Image = MyIcon.ToBitmap()
+            TSButtonLeft.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Centre.ico")
             MyIcon = New Icon(img)
-            rBCenter.Image = MyIcon.ToBitmap()
+            TSButtonMiddle.Image = MyIcon.ToBitmap()
             img.Close()
 
             img = ResourceAssembly.GetManifestResourceStream("PowerPanels.Right.ico")
             MyIcon = New Icon(img)
-            rBRight.Image = MyIcon.ToBitmap()
+            TSButtonRight.Image = MyIcon.ToBitmap()
             img.Close()
 
             ' These items are created here, not in the designer, so the context menu is empty if
@@ -131,76 +128,25 @@ Partial Public Class CommentSource
             Me.MenuCopy.Image = Me.Caller.ImageList16.Images(4)
             Me.MenuPaste.Image = Me.Caller.ImageList16.Images(14)
 
-            Me.cMSComments.Items.Add(Me.MenuUndo)
-            Me.cMSComments.Items.Add(Me.MenuRedo)
-            Me.cMSComments.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            Me.cMSComments.Items.Add(Me.MenuCut)
-            Me.cMSComments.Items.Add(Me.MenuCopy)
-            Me.cMSComments.Items.Add(Me.MenuPaste)
-            Me.cMSComments.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            Me.cMSComments.Items.Add(Me.MenuSelectAll)
-            Me.cMSComments.Items.Add(New System.Windows.Forms.ToolStripSeparator())
-            Me.cMSComments.Items.Add(Me.MenuBackColor)
+            Me.PopupMenu.Items.Add(Me.MenuUndo)
+            Me.PopupMenu.Items.Add(Me.MenuRedo)
+            Me.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            Me.PopupMenu.Items.Add(Me.MenuCut)
+            Me.PopupMenu.Items.Add(Me.MenuCopy)
+            Me.PopupMenu.Items.Add(Me.MenuPaste)
+            Me.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            Me.PopupMenu.Items.Add(Me.MenuSelectAll)
+            Me.PopupMenu.Items.Add(New System.Windows.Forms.ToolStripSeparator())
+            Me.PopupMenu.Items.Add(Me.MenuBackColor)
 
         Catch e As Exception
         End Try
 
     End Sub
 
-    Friend Sub ShowComments(ByVal MyItem As IBaseDocument)
-
-        ' Clearing first means that if reading the document's comments throws, the box stays empty
-        ' and keeps none of the previous document's text.
-        Me.rtbComments.Text = ""
-        Try
-            Me.Comments = MyItem.Comments
-
-        Catch e As Exception
-            Me.rtbComments.Text = ""
-        End Try
-
-    End Sub
 
 
-    ''' <summary>
-    ''' This replaces the panel's visible content as a side effect. It returns the box's plain Text,
-    ''' not the string passed in.
-    ''' </summary>
-    Friend Function GetComments(ByVal MyComments As String) As String
-        Me.rtbComments.Text = ""
-        Me.Comments = MyComments
-        Return Me.rtbComments.Text
-    End Function
 
-    Public ReadOnly Property CommentFile() As String
-
-        Get
-
-            Dim di As DirectoryInfo
-
-            Dim DirectoryPath As String
-
-            ' The getter has side effects, but only on the first read. It picks a unique folder
-            ' under the solution's user directory, for example
-            ' <UserDirectory>\<unique>\CPComments.rtf. It recursively deletes any existing folder
-            ' with that name, recreates it and clears the comments. The .rtf file itself is not
-            ' written here.
-            If mvarCommentFile = "" Then
-                DirectoryPath = Me.Caller.Solution.UserDirectory & "\" & UniqueName(False, True)
-                mvarCommentFile = DirectoryPath & "\CPComments.rtf"
-
-                di = New System.IO.DirectoryInfo(DirectoryPath)
-                If di.Exists Then
-                    di.Delete(True)
-                End If
-                di.Create()
-                Me.Comments = ""
-            End If
-
-            Return mvarCommentFile
-        End Get
-
-    End Property
 #End Region
 
 End Class

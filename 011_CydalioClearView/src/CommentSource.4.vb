@@ -1,7 +1,7 @@
 Partial Public Class CommentSource
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub TSButtonInserImage_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TSButtonInserImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSButtonInserImage.Click
         Dim F As DataFormats.Format
         Dim img As Image
         Dim File As String
@@ -33,7 +33,7 @@ Partial Public Class CommentSource
         End Try
     End Sub
 
-    Private Sub MenuIndentNone_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndentNone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndentNone.Click
         Try
             ' SelectionIndent is in pixels and applies to the paragraphs in the selection, or the
             ' one at the caret.
@@ -42,42 +42,42 @@ Partial Public Class CommentSource
         End Try
     End Sub
 
-    Private Sub MenuIndent5_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndent5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndent5.Click
         Try
             RTBComments.SelectionIndent = 5
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuIndent10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndent10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndent10.Click
         Try
             RTBComments.SelectionIndent = 10
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuIndent15_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndent15_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndent15.Click
         Try
             RTBComments.SelectionIndent = 15
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuIndent20_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndent20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndent20.Click
         Try
             RTBComments.SelectionIndent = 20
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuIndent25_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuIndent25_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuIndent25.Click
         Try
             RTBComments.SelectionIndent = 25
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuBulletsAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuBulletsAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuBulletsAdd.Click
         Try
             ' Set before turning bullets on so the new bullets use this indent.
             RTBComments.BulletIndent = 10
@@ -86,7 +86,7 @@ Partial Public Class CommentSource
         End Try
     End Sub
 
-    Private Sub MenuBulletsRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuBulletsRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuBulletsRemove.Click
         Try
             RTBComments.SelectionBullet = False
         Catch ex As Exception
@@ -135,7 +135,7 @@ Partial Public Class CommentSource
         End Try
     End Sub
 
-    Private Sub MenuBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuBackColor.Click
         Try
             ColorDialog1.Color = RTBComments.BackColor
             If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -145,41 +145,41 @@ Partial Public Class CommentSource
         End Try
     End Sub
 
-    Private Sub MenuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCopy.Click
         Try
             Call RTBComments.Copy()
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuCut_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuCut.Click
         Try
             Call RTBComments.Cut()
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuPaste.Click
         Try
             Call RTBComments.Paste()
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub MenuRedo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuRedo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuRedo.Click
         ' Checked again at click time because the menu state was set when it opened.
         If RTBComments.CanRedo Then
             Call RTBComments.Redo()
         End If
     End Sub
 
-    Private Sub MenuUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuUndo.Click
         If RTBComments.CanUndo Then
             Call RTBComments.Undo()
         End If
     End Sub
 
-    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSelectAll.Click
         Try
             Call RTBComments.SelectAll()
         Catch ex As Exception
