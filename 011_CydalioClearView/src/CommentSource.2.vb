@@ -15,8 +15,6 @@ Partial Public Class CommentSource
     Sub New()
 
         InitializeComponent()
-        ' PrepareMenus reads Caller for the theme colour and the shared image list.
-        Me.PrepareMenus()
 
         mvarCommentFile = ""
 
