@@ -523,11 +523,7 @@ Partial Public Class AdomdPivotTable
                 MySegmentation.SegmentationCells.Add(MySegmentationCell)
             Next
         Next
-        MySegmentation.SegmentationCells.Sort(New Cydalio.Olap.Data.SegmentationCellComparer())
-        MySegmentation.PrepareSegmentSummary()
-        MySegmentation.PrepareDefaultSegmentTypes()
-        MySegmentation.PrepareExpectedSegmentTypes()
-        MySegmentation.PrepareFoundSegmentTypes()
+        MySegmentation.PrepareSegments()
         For Each MySegmentationCell As Cydalio.Olap.Data.ISegmentationCell In MySegmentation.SegmentationCells
             Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = If(String.IsNullOrEmpty(MySegmentationCell.Style), Nothing, Me.Styles(MySegmentationCell.Style))
             If MyStyle IsNot Nothing Then Me.SetCellStyle(MySegmentationCell.Row, MySegmentationCell.Column, MyStyle)

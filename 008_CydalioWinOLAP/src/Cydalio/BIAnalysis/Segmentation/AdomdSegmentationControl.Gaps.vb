@@ -146,11 +146,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
         ''' <summary>Sorts the segmentation's cells again and sets their segments anew.</summary>
         Public Overrides Sub ResetSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation)
             If MySegmentation Is Nothing Then Exit Sub
-            MySegmentation.SegmentationCells.Sort(New SegmentationCellComparer())
-            MySegmentation.PrepareSegmentSummary()
-            MySegmentation.PrepareDefaultSegmentTypes()
-            MySegmentation.PrepareExpectedSegmentTypes()
-            MySegmentation.PrepareFoundSegmentTypes()
+            MySegmentation.PrepareSegments()
         End Sub
 
         Public Overrides Sub RemoveSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation)
