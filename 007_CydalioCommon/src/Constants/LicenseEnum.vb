@@ -21,6 +21,8 @@ Namespace Constants
         None = 0
         Free_Edition = None
         Evaluation = Trial
+        ''' <summary>The edition a control reports when it sits on no form that supplies a licence (011 DataRankAnalysis).</summary>
+        Academic = 12
     End Enum
 
 End Namespace
