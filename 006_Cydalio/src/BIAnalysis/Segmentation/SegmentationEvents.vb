@@ -43,5 +43,14 @@ Public Enum SegmentationEvents
     AddCurrentMemberGraph
     ctlInitialized
     ctlDataChanged
+    ''' <summary>
+    ''' Handled by the segmentation editor's status bar (011 PowerSegmentation.7); nothing raises them yet.
+    ''' </summary>
+    SAUpdateData
+    SAUpdateDataCompleted
+    SAClear
+    SAChangeSelection
+    EPFill
+    EPUpdateWPButtonSelectGroups
 End Enum
 End Namespace

@@ -109,5 +109,14 @@ Public Enum PivotTableEvents
     LayoutChanged
     ResumeHistory
     MemberDeleted
+    ''' <summary>
+    ''' Handled by the MDX editor's status bar (011 PowerMDXEditor.7); nothing raises them yet.
+    ''' </summary>
+    ViewStateFailed
+    NestedMeasureSeparating
+    NestedMeasureSeparated
+    FontChanged
+    ViewStateDisposed
+    PanelDisposing
 End Enum
 End Namespace

@@ -21,5 +21,11 @@ Public Enum SQLTableEvents
     OnQueryLoading = DisplayingCellset
     OnQueryExecuted = ExecutionCompleted
     OnQueryError = ExecutionError
+    ''' <summary>
+    ''' Handled by the SQL editor's status bar (011 PowerSQLEditor.5); nothing raises them yet.
+    ''' </summary>
+    Preparing
+    SqlCommand
+    ErrMessage
 End Enum
 End Namespace
