@@ -76,7 +76,7 @@ Public Enum SuperHeaderTypeEnum
     SHT_Olive
     SHT_OfficeXP
     SHT_Office2
-    ' The header types 011's explorer designers (and 006's DialogIsolateMembersMore) name; the ones with no case of their own draw no header.
+    ' The header types 011's designers (and 006's DialogIsolateMembersMore) name; the ones with no case of their own draw no header.
     [Default]
     Gradient
     Office2007
@@ -85,6 +85,14 @@ Public Enum SuperHeaderTypeEnum
     ClearViewStyle
     TranslucentVertical
     ButtonCaption
+    Tabs
+    Caption
+    ThickSuperHeader
+    Office2010
+    PanelHeader
+    TabControl
+    SmartPanel
+    Report
     None = SHT_None
     XP = SHT_OfficeXP
 End Enum

@@ -9,7 +9,7 @@ Public Enum TabLookEnum
     tbaOutlookBar
     tbaToolbar
     tbaNavigator
-    ' The looks 011's explorer designers name; the control draws the ones with no case of their own as its standard look.
+    ' The looks 011's designers name; the control draws the ones with no case of their own as its standard look.
     Rectangle
     Office2007
     Dotnet2
@@ -17,6 +17,8 @@ Public Enum TabLookEnum
     VisualStudio
     Gradient
     Plain
+    Office2010
+    Office
     [Default] = tbaStandard
     OutlookStyle = tbaOutlookBar
 End Enum

@@ -1,0 +1,50 @@
+''' <summary>
+''' Settings that 011's editors and dialogs (RankAnalysis, DialogDesignRankAnalysis, PowerSegmentation,
+''' DialogLinkedParameters, PowerMDXEditor, PowerSQLEditor) set on their smart panels, viewers, grouper
+''' and panel headers and that these hold under no other name, kept as stored values: the panels lay
+''' out and paint with their own shares, offsets, borders and header types.
+''' </summary>
+Partial Public Class SmartPanel
+    Public Property Index As Integer
+    Public Property NoDataText As String
+    Public Property ShowSplitter As Boolean
+    Public Property FocusBorderColor As Color
+    Public Property Draggable As Boolean
+    Public Property ShowShadow As Boolean
+    Public Property GradientAngle As Integer
+    Public Property Style As Cydalio.Common.Constants.VisualStyle
+    Public Property HeaderFont As Font
+    Public Property Source As Object
+
+    ''' <summary>The panel's content controls, read as objects (the first is the query the panel shows).</summary>
+    Public ReadOnly Property Items() As IList
+        Get
+            Return Me.Controls
+        End Get
+    End Property
+End Class
+
+Partial Public Class SmartPanelViewer
+    Public Property Index As Integer
+    Public Property ShowSplitter As Boolean
+    Public Property FocusBorderColor As Color
+    Public Property Draggable As Boolean
+    Public Property Indent As Integer
+    Public Property SmallImage As Image
+End Class
+
+Partial Public Class SmartPanelGrouper
+    Public Property FocusBorderColor As Color
+    Public Property Draggable As Boolean
+End Class
+
+Partial Public Class CPHeader
+    Public Property IsCollapsible As Boolean
+    Public Property Expanded As Boolean
+    Public Property Level As Integer
+    Public Property ShowCloseButton As Boolean
+    Public Property ShowMenuButton As Boolean
+    Public Property SuperToolTip As Object
+    Public Property ImageVisible As Boolean
+    Public Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum
+End Class
