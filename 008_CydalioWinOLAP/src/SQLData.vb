@@ -12,6 +12,8 @@ Public Class SQLData
     Public Property SQLTitle As String
     Public Property SortSQL As String
     Public Property FilterSQL As String
+    ' The help text the SQL editor gives with the query (011 SolutionSource.11).
+    Public Property QueryHelp As String
 
     Public Property Source As Cydalio.Solutions.DataSource
         Get
