@@ -47,4 +47,8 @@ Partial Public Class CPHeader
     Public Property SuperToolTip As Object
     Public Property ImageVisible As Boolean
     Public Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum
+    Public Property GlyphHover As Image
+    Public Property Gradient As Boolean
+    Public Property GradientAngle As Integer
+    Public Property IsActive As Boolean
 End Class
