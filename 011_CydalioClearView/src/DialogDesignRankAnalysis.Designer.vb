@@ -119,24 +119,24 @@ Partial Class DialogDesignRankAnalysis
         'TabCubeObjects
         '
         Me.TabCubeObjects.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
-        Me.TabCubeObjects.BoldSelectedPage = True
+        Me.TabCubeObjects.BoldSelected = True
         Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.TabCubeObjects.ContentMarginBottom = 0
-        Me.TabCubeObjects.ContentMarginLeft = 0
-        Me.TabCubeObjects.ContentMarginRight = 0
-        Me.TabCubeObjects.ContentMarginTop = 0
+        Me.TabCubeObjects.ControlBottomOffset = 0
+        Me.TabCubeObjects.ControlLeftOffset = 0
+        Me.TabCubeObjects.ControlRightOffset = 0
+        Me.TabCubeObjects.ControlTopOffset = 0
         Me.TabCubeObjects.Controls.Add(Me.PageDimensions)
         Me.TabCubeObjects.Controls.Add(Me.PageMeasures)
         Me.TabCubeObjects.Controls.Add(Me.PageSets)
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TabCubeObjects.DrawBorder = False
         Me.TabCubeObjects.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
-        Me.TabCubeObjects.FocusRectangle = True
+        Me.TabCubeObjects.DrawFocus = True
         Me.TabCubeObjects.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.TabCubeObjects.HighlightBorderColor = System.Drawing.Color.FromArgb(49, 106, 197)
         Me.TabCubeObjects.HighlightColor = System.Drawing.Color.White
         Me.TabCubeObjects.HotTrackColor = System.Drawing.Color.FromArgb(59, 135, 255)
-        Me.TabCubeObjects.HotTrackEnabled = False
+        Me.TabCubeObjects.HotTrack = False
         Me.TabCubeObjects.ImageList = Nothing
         Me.TabCubeObjects.Location = New System.Drawing.Point(0, 0)
         Me.TabCubeObjects.MenuColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
@@ -144,18 +144,18 @@ Partial Class DialogDesignRankAnalysis
         Me.TabCubeObjects.RoundedCorners = False
         Me.TabCubeObjects.ScrollButtons = True
         Me.TabCubeObjects.ScrollOffset = 0
-        Me.TabCubeObjects.SelectedPage = Me.PageDimensions
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
         Me.TabCubeObjects.ShowToolTips = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 545)
         Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Tabs
-        Me.TabCubeObjects.TabAreaBackColor = System.Drawing.Color.FromArgb(236, 239, 242)
+        Me.TabCubeObjects.TabAreaColor = System.Drawing.Color.FromArgb(236, 239, 242)
         Me.TabCubeObjects.TabBackColor = System.Drawing.Color.White
         Me.TabCubeObjects.TabForeColor = System.Drawing.Color.Black
         Me.TabCubeObjects.TabIndex = 0
-        Me.TabCubeObjects.TabLook = Cydalio.Win.Controls.TabLookEnum.Outlook
+        Me.TabCubeObjects.TabLook = Cydalio.Win.Controls.TabLookEnum.tbaOutlookBar
         Me.TabCubeObjects.TextAlignment = System.Drawing.StringAlignment.Near
         Me.TabCubeObjects.TextColor = System.Drawing.Color.FromArgb(0, 0, 0)
-        Me.TabCubeObjects.TextHotColor = System.Drawing.Color.FromArgb(0, 0, 0)
+        Me.TabCubeObjects.HotTextColor = System.Drawing.Color.FromArgb(0, 0, 0)
         '
         'PageDimensions
         '
@@ -163,17 +163,17 @@ Partial Class DialogDesignRankAnalysis
         Me.PageDimensions.BorderColor = System.Drawing.Color.Transparent
         Me.PageDimensions.ButtonColor = System.Drawing.Color.Transparent
         Me.PageDimensions.ButtonIcon = Nothing
-        Me.PageDimensions.ButtonRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
+        Me.PageDimensions.HeaderRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
         Me.PageDimensions.Icon = Nothing
         Me.PageDimensions.IconSelected = Nothing
         Me.PageDimensions.Location = New System.Drawing.Point(0, 0)
         Me.PageDimensions.Name = "PageDimensions"
         Me.PageDimensions.Selected = True
         Me.PageDimensions.Size = New System.Drawing.Size(195, 474)
-        Me.PageDimensions.SmallIcon = Nothing
+        Me.PageDimensions.SmallImage = Nothing
         Me.PageDimensions.TabIndex = 2
         Me.PageDimensions.Text = "Dimensions"
-        Me.PageDimensions.ToolTipText = ""
+        Me.PageDimensions.ToolTip = ""
         '
         'PageMeasures
         '
@@ -181,17 +181,17 @@ Partial Class DialogDesignRankAnalysis
         Me.PageMeasures.BorderColor = System.Drawing.Color.Transparent
         Me.PageMeasures.ButtonColor = System.Drawing.Color.Transparent
         Me.PageMeasures.ButtonIcon = Nothing
-        Me.PageMeasures.ButtonRectangle = New System.Drawing.Rectangle(1, 498, 195, 23)
+        Me.PageMeasures.HeaderRectangle = New System.Drawing.Rectangle(1, 498, 195, 23)
         Me.PageMeasures.Icon = Nothing
         Me.PageMeasures.IconSelected = Nothing
         Me.PageMeasures.Location = New System.Drawing.Point(0, 0)
         Me.PageMeasures.Name = "PageMeasures"
         Me.PageMeasures.Selected = False
         Me.PageMeasures.Size = New System.Drawing.Size(195, 474)
-        Me.PageMeasures.SmallIcon = Nothing
+        Me.PageMeasures.SmallImage = Nothing
         Me.PageMeasures.TabIndex = 0
         Me.PageMeasures.Text = "Measures"
-        Me.PageMeasures.ToolTipText = ""
+        Me.PageMeasures.ToolTip = ""
         '
         'PageSets
         '
@@ -199,62 +199,62 @@ Partial Class DialogDesignRankAnalysis
         Me.PageSets.BorderColor = System.Drawing.Color.Transparent
         Me.PageSets.ButtonColor = System.Drawing.Color.Transparent
         Me.PageSets.ButtonIcon = Nothing
-        Me.PageSets.ButtonRectangle = New System.Drawing.Rectangle(1, 521, 195, 23)
+        Me.PageSets.HeaderRectangle = New System.Drawing.Rectangle(1, 521, 195, 23)
         Me.PageSets.Icon = Nothing
         Me.PageSets.IconSelected = Nothing
         Me.PageSets.Location = New System.Drawing.Point(0, 0)
         Me.PageSets.Name = "PageSets"
         Me.PageSets.Selected = False
         Me.PageSets.Size = New System.Drawing.Size(195, 474)
-        Me.PageSets.SmallIcon = Nothing
+        Me.PageSets.SmallImage = Nothing
         Me.PageSets.TabIndex = 1
         Me.PageSets.Text = "Sets"
-        Me.PageSets.ToolTipText = ""
+        Me.PageSets.ToolTip = ""
         '
         'MainPanel
         '
         Me.MainPanel.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.MainPanel.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.MainPanel.ContentMarginBottom = 0
-        Me.MainPanel.ContentMarginLeft = 0
-        Me.MainPanel.ContentMarginRight = 0
-        Me.MainPanel.ContentMarginTop = 0
+        Me.MainPanel.ControlBottomOffset = 0
+        Me.MainPanel.ControlLeftOffset = 0
+        Me.MainPanel.ControlRightOffset = 0
+        Me.MainPanel.ControlTopOffset = 0
         Me.MainPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainPanel.DrawBorder = False
-        Me.MainPanel.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.MainPanel.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.MainPanel.Location = New System.Drawing.Point(200, 0)
         Me.MainPanel.Name = "MainPanel"
         Me.MainPanel.PanelDirection = Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum.Vertical
-        Me.MainPanel.ShowSplitters = False
+        Me.MainPanel.ShowSplitter = False
         Me.MainPanel.Size = New System.Drawing.Size(592, 546)
-        Me.MainPanel.SmartPanelViewers.Add(Me.SPVData)
-        Me.MainPanel.SmartPanelViewers.Add(Me.SPVTimeMembers)
-        Me.MainPanel.Spacing = 4
+        Me.MainPanel.SmartPanelGroups.Add(Me.SPVData)
+        Me.MainPanel.SmartPanelGroups.Add(Me.SPVTimeMembers)
+        Me.MainPanel.SplitterbarSize = 4
         Me.MainPanel.TabIndex = 2
         '
         'SPVData
         '
         Me.SPVData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPVData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPVData.ContentMarginBottom = 0
-        Me.SPVData.ContentMarginLeft = 0
-        Me.SPVData.ContentMarginRight = 0
-        Me.SPVData.ContentMarginTop = 0
+        Me.SPVData.ControlBottomOffset = 0
+        Me.SPVData.ControlLeftOffset = 0
+        Me.SPVData.ControlRightOffset = 0
+        Me.SPVData.ControlTopOffset = 0
         Me.SPVData.DrawBorder = False
-        Me.SPVData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPVData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPVData.Id = "_0DC82DD-FC14-4505-8D8B-975A8FD9E38"
         Me.SPVData.Index = 0
         Me.SPVData.Location = New System.Drawing.Point(0, 0)
         Me.SPVData.Name = "SPVData"
         Me.SPVData.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
-        Me.SPVData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
-        Me.SPVData.ShowSplitters = False
+        Me.SPVData.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVData.ShowSplitter = False
         Me.SPVData.Size = New System.Drawing.Size(592, 271)
         Me.SPVData.SmartPanelGrouper = Me.MainPanel
         Me.SPVData.SmartPanels.Add(Me.SPRowData)
         Me.SPVData.SmartPanels.Add(Me.SPMeasureData)
         Me.SPVData.SmartPanels.Add(Me.SPFilterData)
-        Me.SPVData.Spacing = 4
+        Me.SPVData.SplitterbarSize = 4
         Me.SPVData.TabIndex = 0
         '
         'SPRowData
@@ -284,13 +284,13 @@ Partial Class DialogDesignRankAnalysis
         '
         'HeaderMembersData
         '
-        Me.HeaderMembersData.BackColorFrom = System.Drawing.Color.Transparent
-        Me.HeaderMembersData.BackColorTo = System.Drawing.Color.Transparent
-        Me.HeaderMembersData.Bounds = New System.Drawing.Rectangle(0, 0, 195, 21)
+        Me.HeaderMembersData.BackColor1 = System.Drawing.Color.Transparent
+        Me.HeaderMembersData.BackColor2 = System.Drawing.Color.Transparent
+        Me.HeaderMembersData.DrawBounds = New System.Drawing.Rectangle(0, 0, 195, 21)
         Me.HeaderMembersData.Description = ""
         Me.HeaderMembersData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
         Me.HeaderMembersData.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.HeaderMembersData.Icon = Nothing
+        Me.HeaderMembersData.Image = Nothing
         Me.HeaderMembersData.Image = Nothing
         Me.HeaderMembersData.IsCollapsible = True
         Me.HeaderMembersData.Level = 0
@@ -299,7 +299,7 @@ Partial Class DialogDesignRankAnalysis
         Me.HeaderMembersData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
         Me.HeaderMembersData.SuperToolTip = Nothing
         Me.HeaderMembersData.Text = "Members data"
-        Me.HeaderMembersData.ToolTipText = ""
+        Me.HeaderMembersData.ToolTip = ""
         '
         'SPMeasureData
         '
@@ -328,13 +328,13 @@ Partial Class DialogDesignRankAnalysis
         '
         'HeaderMeasureData
         '
-        Me.HeaderMeasureData.BackColorFrom = System.Drawing.Color.Transparent
-        Me.HeaderMeasureData.BackColorTo = System.Drawing.Color.Transparent
-        Me.HeaderMeasureData.Bounds = New System.Drawing.Rectangle(0, 0, 195, 21)
+        Me.HeaderMeasureData.BackColor1 = System.Drawing.Color.Transparent
+        Me.HeaderMeasureData.BackColor2 = System.Drawing.Color.Transparent
+        Me.HeaderMeasureData.DrawBounds = New System.Drawing.Rectangle(0, 0, 195, 21)
         Me.HeaderMeasureData.Description = ""
         Me.HeaderMeasureData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
         Me.HeaderMeasureData.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.HeaderMeasureData.Icon = Nothing
+        Me.HeaderMeasureData.Image = Nothing
         Me.HeaderMeasureData.Image = Nothing
         Me.HeaderMeasureData.IsCollapsible = True
         Me.HeaderMeasureData.Level = 0
@@ -343,7 +343,7 @@ Partial Class DialogDesignRankAnalysis
         Me.HeaderMeasureData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
         Me.HeaderMeasureData.SuperToolTip = Nothing
         Me.HeaderMeasureData.Text = "Measure data"
-        Me.HeaderMeasureData.ToolTipText = ""
+        Me.HeaderMeasureData.ToolTip = ""
         '
         'SPFilterData
         '
@@ -372,13 +372,13 @@ Partial Class DialogDesignRankAnalysis
         '
         'HeaderFilterData
         '
-        Me.HeaderFilterData.BackColorFrom = System.Drawing.Color.Transparent
-        Me.HeaderFilterData.BackColorTo = System.Drawing.Color.Transparent
-        Me.HeaderFilterData.Bounds = New System.Drawing.Rectangle(0, 0, 194, 21)
+        Me.HeaderFilterData.BackColor1 = System.Drawing.Color.Transparent
+        Me.HeaderFilterData.BackColor2 = System.Drawing.Color.Transparent
+        Me.HeaderFilterData.DrawBounds = New System.Drawing.Rectangle(0, 0, 194, 21)
         Me.HeaderFilterData.Description = ""
         Me.HeaderFilterData.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
         Me.HeaderFilterData.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.HeaderFilterData.Icon = Nothing
+        Me.HeaderFilterData.Image = Nothing
         Me.HeaderFilterData.Image = Nothing
         Me.HeaderFilterData.IsCollapsible = True
         Me.HeaderFilterData.Level = 0
@@ -387,30 +387,30 @@ Partial Class DialogDesignRankAnalysis
         Me.HeaderFilterData.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
         Me.HeaderFilterData.SuperToolTip = Nothing
         Me.HeaderFilterData.Text = "Filter data"
-        Me.HeaderFilterData.ToolTipText = ""
+        Me.HeaderFilterData.ToolTip = ""
         '
         'SPVTimeMembers
         '
         Me.SPVTimeMembers.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPVTimeMembers.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPVTimeMembers.ContentMarginBottom = 0
-        Me.SPVTimeMembers.ContentMarginLeft = 0
-        Me.SPVTimeMembers.ContentMarginRight = 0
-        Me.SPVTimeMembers.ContentMarginTop = 0
+        Me.SPVTimeMembers.ControlBottomOffset = 0
+        Me.SPVTimeMembers.ControlLeftOffset = 0
+        Me.SPVTimeMembers.ControlRightOffset = 0
+        Me.SPVTimeMembers.ControlTopOffset = 0
         Me.SPVTimeMembers.DrawBorder = False
-        Me.SPVTimeMembers.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPVTimeMembers.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPVTimeMembers.Id = "_F9B8FC1-B58E-44EC-A10A-D275E63E2A6"
         Me.SPVTimeMembers.Index = 0
         Me.SPVTimeMembers.Location = New System.Drawing.Point(0, 275)
         Me.SPVTimeMembers.Name = "SPVTimeMembers"
         Me.SPVTimeMembers.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Horizontal
-        Me.SPVTimeMembers.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
-        Me.SPVTimeMembers.ShowSplitters = False
+        Me.SPVTimeMembers.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVTimeMembers.ShowSplitter = False
         Me.SPVTimeMembers.Size = New System.Drawing.Size(592, 271)
         Me.SPVTimeMembers.SmartPanelGrouper = Me.MainPanel
         Me.SPVTimeMembers.SmartPanels.Add(Me.SPStartMemberData)
         Me.SPVTimeMembers.SmartPanels.Add(Me.SPEndMemberData)
-        Me.SPVTimeMembers.Spacing = 4
+        Me.SPVTimeMembers.SplitterbarSize = 4
         Me.SPVTimeMembers.TabIndex = 2
         Me.SPVTimeMembers.Text = "SmartPanelViewer2"
         '
@@ -441,13 +441,13 @@ Partial Class DialogDesignRankAnalysis
         '
         'HeaderStartTime
         '
-        Me.HeaderStartTime.BackColorFrom = System.Drawing.Color.Transparent
-        Me.HeaderStartTime.BackColorTo = System.Drawing.Color.Transparent
-        Me.HeaderStartTime.Bounds = New System.Drawing.Rectangle(0, 0, 294, 21)
+        Me.HeaderStartTime.BackColor1 = System.Drawing.Color.Transparent
+        Me.HeaderStartTime.BackColor2 = System.Drawing.Color.Transparent
+        Me.HeaderStartTime.DrawBounds = New System.Drawing.Rectangle(0, 0, 294, 21)
         Me.HeaderStartTime.Description = ""
         Me.HeaderStartTime.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
         Me.HeaderStartTime.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.HeaderStartTime.Icon = Nothing
+        Me.HeaderStartTime.Image = Nothing
         Me.HeaderStartTime.Image = Nothing
         Me.HeaderStartTime.IsCollapsible = True
         Me.HeaderStartTime.Level = 0
@@ -456,7 +456,7 @@ Partial Class DialogDesignRankAnalysis
         Me.HeaderStartTime.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
         Me.HeaderStartTime.SuperToolTip = Nothing
         Me.HeaderStartTime.Text = "Start Time"
-        Me.HeaderStartTime.ToolTipText = ""
+        Me.HeaderStartTime.ToolTip = ""
         '
         'SPEndMemberData
         '
@@ -485,13 +485,13 @@ Partial Class DialogDesignRankAnalysis
         '
         'HeaderEndTime
         '
-        Me.HeaderEndTime.BackColorFrom = System.Drawing.Color.Transparent
-        Me.HeaderEndTime.BackColorTo = System.Drawing.Color.Transparent
-        Me.HeaderEndTime.Bounds = New System.Drawing.Rectangle(0, 0, 294, 21)
+        Me.HeaderEndTime.BackColor1 = System.Drawing.Color.Transparent
+        Me.HeaderEndTime.BackColor2 = System.Drawing.Color.Transparent
+        Me.HeaderEndTime.DrawBounds = New System.Drawing.Rectangle(0, 0, 294, 21)
         Me.HeaderEndTime.Description = ""
         Me.HeaderEndTime.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Bold)
         Me.HeaderEndTime.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.HeaderEndTime.Icon = Nothing
+        Me.HeaderEndTime.Image = Nothing
         Me.HeaderEndTime.Image = Nothing
         Me.HeaderEndTime.IsCollapsible = True
         Me.HeaderEndTime.Level = 0
@@ -500,7 +500,7 @@ Partial Class DialogDesignRankAnalysis
         Me.HeaderEndTime.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Caption
         Me.HeaderEndTime.SuperToolTip = Nothing
         Me.HeaderEndTime.Text = "End Time"
-        Me.HeaderEndTime.ToolTipText = ""
+        Me.HeaderEndTime.ToolTip = ""
         '
         'DialogDesignRankAnalysis
         '

@@ -80,9 +80,9 @@ Partial Public Class DialogLinkedParameters
 
 					For Each mvarPanelNode In mvarSheet.MyPanelContainer.MySinglePanel
 
-						If mvarPanelNode.MySmartPanels IsNot Nothing AndAlso mvarPanelNode.MySmartPanels.Count > 0 Then
+						If mvarPanelNode.SmartPanels IsNot Nothing AndAlso mvarPanelNode.SmartPanels.Count > 0 Then
 
-							For Each mvarPanel In mvarPanelNode.MySmartPanels
+							For Each mvarPanel In mvarPanelNode.SmartPanels
 
 								mvarPanelRootNode = New TreeNode(mvarPanel.myID.ToString(), 9, 9)
 

@@ -128,7 +128,7 @@ Partial Class DialogLinkedParameters
         Me.SPAvailable.ContentMarginLeft = 0
         Me.SPAvailable.ContentMarginRight = 0
         Me.SPAvailable.ContentMarginTop = 0
-        Me.SPAvailable.Controls.Add(Me.SuperHeader1)
+        Me.SPAvailable.CPHeaders.Add(Me.SuperHeader1)
         Me.SPAvailable.Dock = System.Windows.Forms.DockStyle.Left
         Me.SPAvailable.DropShadow = False
         Me.SPAvailable.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
@@ -146,22 +146,22 @@ Partial Class DialogLinkedParameters
         '
         'SuperHeader1
         '
-        Me.SuperHeader1.BackColor = System.Drawing.Color.White
+        Me.SuperHeader1.BackColor1 = System.Drawing.Color.White
         Me.SuperHeader1.BorderColor = System.Drawing.Color.White
-        Me.SuperHeader1.Bounds = New System.Drawing.Rectangle(0, 0, 200, 21)
-        Me.SuperHeader1.BTooltip = ""
+        Me.SuperHeader1.DrawBounds = New System.Drawing.Rectangle(0, 0, 200, 21)
+        Me.SuperHeader1.ToolTip = ""
         Me.SuperHeader1.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.SuperHeader1.ForeColor = System.Drawing.Color.Black
-        Me.SuperHeader1.Glyph = Nothing
+        Me.SuperHeader1.GlyphImage = Nothing
         Me.SuperHeader1.GlyphHover = Nothing
         Me.SuperHeader1.Gradient = True
         Me.SuperHeader1.GradientAngle = 0
-        Me.SuperHeader1.HasButton = False
-        Me.SuperHeader1.HasCollapseButton = False
-        Me.SuperHeader1.HeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ThickSuperHeader
+        Me.SuperHeader1.ShowMenuButton = False
+        Me.SuperHeader1.IsCollapsible = False
+        Me.SuperHeader1.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ThickSuperHeader
         Me.SuperHeader1.Image = Nothing
         Me.SuperHeader1.Text = "Available Parameters"
-        Me.SuperHeader1.ToolTipText = ""
+        Me.SuperHeader1.ToolTip = ""
         '
         'Splitter1
         '
@@ -180,7 +180,7 @@ Partial Class DialogLinkedParameters
         Me.SPDependent.ContentMarginLeft = 0
         Me.SPDependent.ContentMarginRight = 0
         Me.SPDependent.ContentMarginTop = 0
-        Me.SPDependent.Controls.Add(Me.SuperHeader2)
+        Me.SPDependent.CPHeaders.Add(Me.SuperHeader2)
         Me.SPDependent.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPDependent.DropShadow = False
         Me.SPDependent.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
@@ -198,22 +198,22 @@ Partial Class DialogLinkedParameters
         '
         'SuperHeader2
         '
-        Me.SuperHeader2.BackColor = System.Drawing.Color.White
+        Me.SuperHeader2.BackColor1 = System.Drawing.Color.White
         Me.SuperHeader2.BorderColor = System.Drawing.Color.White
-        Me.SuperHeader2.Bounds = New System.Drawing.Rectangle(0, 0, 248, 21)
-        Me.SuperHeader2.BTooltip = ""
+        Me.SuperHeader2.DrawBounds = New System.Drawing.Rectangle(0, 0, 248, 21)
+        Me.SuperHeader2.ToolTip = ""
         Me.SuperHeader2.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.SuperHeader2.ForeColor = System.Drawing.Color.Black
-        Me.SuperHeader2.Glyph = Nothing
+        Me.SuperHeader2.GlyphImage = Nothing
         Me.SuperHeader2.GlyphHover = Nothing
         Me.SuperHeader2.Gradient = True
         Me.SuperHeader2.GradientAngle = 0
-        Me.SuperHeader2.HasButton = False
-        Me.SuperHeader2.HasCollapseButton = False
-        Me.SuperHeader2.HeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ThickSuperHeader
+        Me.SuperHeader2.ShowMenuButton = False
+        Me.SuperHeader2.IsCollapsible = False
+        Me.SuperHeader2.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.ThickSuperHeader
         Me.SuperHeader2.Image = Nothing
         Me.SuperHeader2.Text = "Depenedent Parameters"
-        Me.SuperHeader2.ToolTipText = ""
+        Me.SuperHeader2.ToolTip = ""
         '
         'tvParameters
         '

@@ -39,12 +39,6 @@ Partial Public Class FormPrintReport
         mvarPrintProcedure = MyPrintProcedure
     End Sub
 
-    Protected Overridable Sub InitailiseControlState()
-        Me.mvarCVPrintDocument = New CVPrintDocument(Nothing)
-
-        'Assign the properties to the appropriate controls.
-        Me.PrintDocument.Assign(Me.mvarCVPrintDocument)
-    End Sub
 
     Private Sub OnRealPrintButtonClick(ByVal sender As Object, ByVal e As System.EventArgs)
         Try

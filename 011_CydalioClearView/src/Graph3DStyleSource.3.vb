@@ -105,7 +105,7 @@ Partial Public Class Graph3DStyleSource
                 ' Counter follows the same enum order used to fill cmbStyleColorset, so it is the
                 ' matching item index.
                 For Each ColorSet In [Enum].GetValues(GetType(ColorSetEnum))
-                    If CInt(mvarPivotGraph.ColorSet) = CInt(ColorSet) Then
+                    If CInt(mvarPivotGraph.ChartGroups.ContourStyles.ColorSet) = CInt(ColorSet) Then
                         cmbStyleColorset.SelectedIndex = Counter
                         Exit For
                     End If

@@ -26,7 +26,7 @@ Partial Public Class GraphSeriesStyleSource
             objChartGroup = MyPivotGraph2D.ChartGroups.Group0
             ' Must pick the same axis as the Y1Series/Y2Series choice below, or the combo entries
             ' will not line up with the style series.
-            If MyPivotGraph2D.UseY2Axis Then objChartGroup = MyPivotGraph2D.ChartGroups.Group1
+            If MyPivotGraph2D.IsAxisY2Selected Then objChartGroup = MyPivotGraph2D.ChartGroups.Group1
 
             ' With no series the combo stays empty and SelectedIndex remains -1.
             If objChartGroup.ChartData.SeriesList.Count > 0 Then
@@ -123,7 +123,7 @@ Partial Public Class GraphSeriesStyleSource
                         If mvarPivotGraph2D.Graph.Data.Series IsNot Nothing Then
                             MyPivotSeries = Nothing
 
-                            If PivotGraph2D.UseY2Axis Then
+                            If PivotGraph2D.IsAxisY2Selected Then
                                 MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y2Series
                             Else
                                 MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y1Series
@@ -188,7 +188,7 @@ Partial Public Class GraphSeriesStyleSource
                     If mvarPivotGraph2D.Graph.Data.Series IsNot Nothing Then
                         MyPivotSeries = Nothing
 
-                        If PivotGraph2D.UseY2Axis Then
+                        If PivotGraph2D.IsAxisY2Selected Then
                             MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y2Series
                         Else
                             MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y1Series

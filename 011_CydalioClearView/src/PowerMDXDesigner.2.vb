@@ -185,13 +185,13 @@ Partial Public Class PowerMDXDesigner
         Then
             ThisHeader = DirectCast(ThisPanel.SmartHeaderControl(0), CPHeader)
 
-            If ThisHeader.HeaderControl Is Nothing _
+            If ThisHeader.Tag Is Nothing _
             Then
                 Exit Sub
 
-            ElseIf ThisHeader.HeaderControl.GetType Is GetType(ApplicationError) _
+            ElseIf ThisHeader.Tag.GetType Is GetType(ApplicationError) _
             Then
-                MyError = DirectCast(ThisHeader.HeaderControl, ApplicationError)
+                MyError = DirectCast(ThisHeader.Tag, ApplicationError)
 
                 ShowMessage(MyError.ErrorSource, MyError.MessageCollection)
             End If

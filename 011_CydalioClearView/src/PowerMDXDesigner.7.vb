@@ -29,7 +29,7 @@ Partial Public Class PowerMDXDesigner
             If (DR = Windows.Forms.DialogResult.OK) Then
                 ' Read before the Finally block disposes the form.
                 MyTempParserFunction = FormFunctions.ParserFunction
-                OK = FormFunctions.OK
+                OK = FormFunctions.DialogOk
                 Return MyTempParserFunction
             Else
                 Return Nothing

@@ -569,21 +569,21 @@ Partial Public Class PowerMDXEditor
         Me.TabCubeObjects.ActiveTabColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.TabCubeObjects.AutoColorSchema = True
         Me.TabCubeObjects.BackColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
-        Me.TabCubeObjects.MarginBottom = 0
-        Me.TabCubeObjects.MarginLeft = 0
-        Me.TabCubeObjects.MarginRight = 0
-        Me.TabCubeObjects.MarginTop = 0
-        Me.TabCubeObjects.TabPages.Add(Me.PageDimensions)
-        Me.TabCubeObjects.TabPages.Add(Me.PageMeasures)
-        Me.TabCubeObjects.TabPages.Add(Me.PageSets)
+        Me.TabCubeObjects.ControlBottomOffset = 0
+        Me.TabCubeObjects.ControlLeftOffset = 0
+        Me.TabCubeObjects.ControlRightOffset = 0
+        Me.TabCubeObjects.ControlTopOffset = 0
+        Me.TabCubeObjects.CPTabPages.Add(Me.PageDimensions)
+        Me.TabCubeObjects.CPTabPages.Add(Me.PageMeasures)
+        Me.TabCubeObjects.CPTabPages.Add(Me.PageSets)
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TabCubeObjects.DrawFocusRectangle = False
+        Me.TabCubeObjects.DrawFocus = False
         Me.TabCubeObjects.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
-        Me.TabCubeObjects.FlatBorder = True
+        Me.TabCubeObjects.FlatBorders = True
         Me.TabCubeObjects.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.TabCubeObjects.HotTrackBorderColor = System.Drawing.Color.FromArgb(CType(CType(49, Byte), Integer), CType(CType(106, Byte), Integer), CType(CType(197, Byte), Integer))
+        Me.TabCubeObjects.HighlightBorderColor = System.Drawing.Color.FromArgb(CType(CType(49, Byte), Integer), CType(CType(106, Byte), Integer), CType(CType(197, Byte), Integer))
         Me.TabCubeObjects.HotTrackColor = System.Drawing.Color.White
-        Me.TabCubeObjects.HotTrackTextColor = System.Drawing.Color.FromArgb(CType(CType(59, Byte), Integer), CType(CType(135, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.TabCubeObjects.HotTextColor = System.Drawing.Color.FromArgb(CType(CType(59, Byte), Integer), CType(CType(135, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.TabCubeObjects.ImageVisible = False
         Me.TabCubeObjects.ImageList = Nothing
         Me.TabCubeObjects.Location = New System.Drawing.Point(0, 20)
@@ -592,8 +592,8 @@ Partial Public Class PowerMDXEditor
         Me.TabCubeObjects.Multiline = False
         Me.TabCubeObjects.RoundedTabs = True
         Me.TabCubeObjects.SelectedPageIndex = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageDimensions
-        Me.TabCubeObjects.ShowSuperHeader = True
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
+        Me.TabCubeObjects.ShowHeader = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 474)
         Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Office2010
         Me.TabCubeObjects.TabAreaColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(239, Byte), Integer), CType(CType(242, Byte), Integer))
@@ -609,7 +609,7 @@ Partial Public Class PowerMDXEditor
         '
         Me.PageDimensions.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageDimensions.BorderColor = System.Drawing.Color.Transparent
-        Me.PageDimensions.GradientColor = System.Drawing.Color.Transparent
+        Me.PageDimensions.BackColor2 = System.Drawing.Color.Transparent
         Me.PageDimensions.HeaderImage = Nothing
         Me.PageDimensions.HeaderRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
         Me.PageDimensions.Icon = Nothing
@@ -620,14 +620,14 @@ Partial Public Class PowerMDXEditor
         Me.PageDimensions.Size = New System.Drawing.Size(195, 403)
         Me.PageDimensions.SmallImage = Nothing
         Me.PageDimensions.TabIndex = 0
-        Me.PageDimensions.Caption = "Dimensions"
-        Me.PageDimensions.ToolTipText = ""
+        Me.PageDimensions.Text = "Dimensions"
+        Me.PageDimensions.ToolTip = ""
         '
         'PageMeasures
         '
         Me.PageMeasures.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageMeasures.BorderColor = System.Drawing.Color.Transparent
-        Me.PageMeasures.GradientColor = System.Drawing.Color.Transparent
+        Me.PageMeasures.BackColor2 = System.Drawing.Color.Transparent
         Me.PageMeasures.HeaderImage = Nothing
         Me.PageMeasures.HeaderRectangle = New System.Drawing.Rectangle(1, 427, 195, 23)
         Me.PageMeasures.Icon = Nothing
@@ -638,14 +638,14 @@ Partial Public Class PowerMDXEditor
         Me.PageMeasures.Size = New System.Drawing.Size(195, 403)
         Me.PageMeasures.SmallImage = Nothing
         Me.PageMeasures.TabIndex = 1
-        Me.PageMeasures.Caption = "Measures"
-        Me.PageMeasures.ToolTipText = ""
+        Me.PageMeasures.Text = "Measures"
+        Me.PageMeasures.ToolTip = ""
         '
         'PageSets
         '
         Me.PageSets.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageSets.BorderColor = System.Drawing.Color.Transparent
-        Me.PageSets.GradientColor = System.Drawing.Color.Transparent
+        Me.PageSets.BackColor2 = System.Drawing.Color.Transparent
         Me.PageSets.HeaderImage = Nothing
         Me.PageSets.HeaderRectangle = New System.Drawing.Rectangle(1, 450, 195, 23)
         Me.PageSets.Icon = Nothing
@@ -656,8 +656,8 @@ Partial Public Class PowerMDXEditor
         Me.PageSets.Size = New System.Drawing.Size(195, 403)
         Me.PageSets.SmallImage = Nothing
         Me.PageSets.TabIndex = 2
-        Me.PageSets.Caption = "Sets"
-        Me.PageSets.ToolTipText = ""
+        Me.PageSets.Text = "Sets"
+        Me.PageSets.ToolTip = ""
         '
         'PageFunctions
         '
@@ -716,24 +716,24 @@ Partial Public Class PowerMDXEditor
         '
         Me.SPVData.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPVData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
-        Me.SPVData.MarginBottom = 0
-        Me.SPVData.MarginLeft = 0
-        Me.SPVData.MarginRight = 0
-        Me.SPVData.MarginTop = 0
+        Me.SPVData.ControlBottomOffset = 0
+        Me.SPVData.ControlLeftOffset = 0
+        Me.SPVData.ControlRightOffset = 0
+        Me.SPVData.ControlTopOffset = 0
         Me.SPVData.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPVData.DrawBorder = False
-        Me.SPVData.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPVData.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPVData.ID = "_3AF3475-683B-403F-8BE3-F7A717C82D8"
         Me.SPVData.Index = 0
         Me.SPVData.Location = New System.Drawing.Point(0, 0)
         Me.SPVData.Name = "SPVData"
         Me.SPVData.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Vertical
-        Me.SPVData.Percentage = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPVData.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPVData.ShowSplitter = False
         Me.SPVData.Size = New System.Drawing.Size(592, 196)
-        Me.SPVData.SmartPanelMenu = Nothing
+        Me.SPVData.ContextMenuStrip = Nothing
         Me.SPVData.SmartPanels.Add(Me.SPTable)
-        Me.SPVData.SplitterWidth = 4
+        Me.SPVData.SplitterbarSize = 4
         Me.SPVData.TabIndex = 0
         Me.SPVData.Text = "SmartPanelViewer1"
         '
@@ -764,13 +764,13 @@ Partial Public Class PowerMDXEditor
         '
         'CPHeader1
         '
-        Me.CPHeader1.BackColor = System.Drawing.Color.Transparent
+        Me.CPHeader1.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHeader1.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeader1.Bounds = New System.Drawing.Rectangle(0, 0, 592, 21)
+        Me.CPHeader1.DrawBounds = New System.Drawing.Rectangle(0, 0, 592, 21)
         Me.CPHeader1.Description = ""
         Me.CPHeader1.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHeader1.ForeColor = System.Drawing.Color.Black
-        Me.CPHeader1.Icon = Nothing
+        Me.CPHeader1.Image = Nothing
         Me.CPHeader1.Image = Nothing
         Me.CPHeader1.Expanded = True
         Me.CPHeader1.Indent = 3
@@ -779,7 +779,7 @@ Partial Public Class PowerMDXEditor
         Me.CPHeader1.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.PanelHeader
         Me.CPHeader1.Tag = Nothing
         Me.CPHeader1.Text = "Table Results"
-        Me.CPHeader1.ToolTipText = ""
+        Me.CPHeader1.ToolTip = ""
         '
         'TabMain
         '
@@ -852,13 +852,13 @@ Partial Public Class PowerMDXEditor
         '
         'CPHeader2
         '
-        Me.CPHeader2.BackColor = System.Drawing.SystemColors.Control
+        Me.CPHeader2.BackColor1 = System.Drawing.SystemColors.Control
         Me.CPHeader2.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeader2.Bounds = New System.Drawing.Rectangle(0, 0, 590, 21)
+        Me.CPHeader2.DrawBounds = New System.Drawing.Rectangle(0, 0, 590, 21)
         Me.CPHeader2.Description = ""
         Me.CPHeader2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.CPHeader2.ForeColor = System.Drawing.Color.Black
-        Me.CPHeader2.Icon = Nothing
+        Me.CPHeader2.Image = Nothing
         Me.CPHeader2.Image = Nothing
         Me.CPHeader2.Expanded = True
         Me.CPHeader2.Indent = 3
@@ -867,7 +867,7 @@ Partial Public Class PowerMDXEditor
         Me.CPHeader2.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.PanelHeader
         Me.CPHeader2.Tag = Nothing
         Me.CPHeader2.Text = "MDX"
-        Me.CPHeader2.ToolTipText = ""
+        Me.CPHeader2.ToolTip = ""
         '
         'PowerMDXEditor
         '

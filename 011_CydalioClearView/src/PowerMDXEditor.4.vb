@@ -26,7 +26,7 @@ Partial Public Class PowerMDXEditor
             ' loaded then.
             If mvarPivotFunctionSource Is Nothing Then
                 mvarPivotFunctionSource = MeasureAreaSource.GetPivotFunctionSource(Me.Connection, Me.OlapSettings.DataMember)
-                mvarPivotFunctionSource.Load()
+                mvarPivotFunctionSource.InitialiseControlState()
             End If
 
             Return mvarPivotFunctionSource

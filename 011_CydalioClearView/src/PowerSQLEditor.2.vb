@@ -587,18 +587,18 @@ Partial Public Class PowerSQLEditor
         '
         'CPHeaderResults
         '
-        Me.CPHeaderResults.BackColor = System.Drawing.Color.Transparent
+        Me.CPHeaderResults.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHeaderResults.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeaderResults.Bounds = New System.Drawing.Rectangle(0, 0, 592, 21)
+        Me.CPHeaderResults.DrawBounds = New System.Drawing.Rectangle(0, 0, 592, 21)
         Me.CPHeaderResults.Description = ""
         Me.CPHeaderResults.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHeaderResults.ForeColor = System.Drawing.Color.Black
-        Me.CPHeaderResults.Icon = Nothing
+        Me.CPHeaderResults.Image = Nothing
         Me.CPHeaderResults.Image = Nothing
         Me.CPHeaderResults.ImageVisible = True
         Me.CPHeaderResults.Indent = 0
         Me.CPHeaderResults.ShowCloseButton = False
-        Me.CPHeaderResults.ShowCollapseButton = False
+        Me.CPHeaderResults.IsCollapsible = False
         Me.CPHeaderResults.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Office2007
         Me.CPHeaderResults.SuperToolTip = Nothing
         Me.CPHeaderResults.Text = "Table Results"
@@ -651,18 +651,18 @@ Partial Public Class PowerSQLEditor
         '
         'CPHeaderEditor
         '
-        Me.CPHeaderEditor.BackColor = System.Drawing.Color.Transparent
+        Me.CPHeaderEditor.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHeaderEditor.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeaderEditor.Bounds = New System.Drawing.Rectangle(0, 0, 592, 21)
+        Me.CPHeaderEditor.DrawBounds = New System.Drawing.Rectangle(0, 0, 592, 21)
         Me.CPHeaderEditor.Description = ""
         Me.CPHeaderEditor.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHeaderEditor.ForeColor = System.Drawing.Color.Black
-        Me.CPHeaderEditor.Icon = Nothing
+        Me.CPHeaderEditor.Image = Nothing
         Me.CPHeaderEditor.Image = Nothing
         Me.CPHeaderEditor.ImageVisible = True
         Me.CPHeaderEditor.Indent = 5
         Me.CPHeaderEditor.ShowCloseButton = False
-        Me.CPHeaderEditor.ShowCollapseButton = False
+        Me.CPHeaderEditor.IsCollapsible = False
         Me.CPHeaderEditor.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.Office2007
         Me.CPHeaderEditor.SuperToolTip = Nothing
         Me.CPHeaderEditor.Text = "SQL Editor"

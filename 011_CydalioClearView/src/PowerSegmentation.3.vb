@@ -106,23 +106,23 @@ ILocalization, ILicense, IImageList, IColorSchema
 
             ' Built once on first access and then reused; this needs Caller to be set already,
             ' because its PowerRepository is read here.
-            If Me.LayoutControl Is Nothing Then
-                Me.LayoutControl = New BIAnalysis.Segmentation.SegmentationControl(Me.ColorSchema, Me.RepositoryDataSource)
-                Me.LayoutControl.FullDepartmentEnabled = Me.StaffPerspective
-                Me.LayoutControl.Repository = Me.Caller.PowerRepository
-                Me.LayoutControl.FullProductEnabled = Me.GoodsPerspective
+            If Me.mvarSegmentationControl Is Nothing Then
+                Me.mvarSegmentationControl = New BIAnalysis.Segmentation.SegmentationControl(Me.ColorSchema, Me.RepositoryDataSource)
+                Me.mvarSegmentationControl.FullDepartmentEnabled = Me.StaffPerspective
+                Me.mvarSegmentationControl.Repository = Me.Caller.PowerRepository
+                Me.mvarSegmentationControl.FullProductEnabled = Me.GoodsPerspective
                 ' InitializeLayout runs after the department, product and repository settings are
                 ' assigned and before the control is added to the panel.
-                Me.LayoutControl.InitializeLayout()
-                Me.LayoutControl.HostPanel = Me.pnlSegmentation
-                Me.pnlSegmentation.Controls.Add(Me.LayoutControl)
+                Me.mvarSegmentationControl.InitializeLayout()
+                Me.mvarSegmentationControl.HostPanel = Me.pnlSegmentation
+                Me.pnlSegmentation.Controls.Add(Me.mvarSegmentationControl)
                 Me.pnlSegmentation.ColorSchema = Me.ColorSchema
                 Me.tbnNodesAsSegments.Checked = False
                 Me.tbnNodesAsCustomers.Checked = False
                 Me.tbnNodesAsSales.Checked = False
                 ' Exactly one node-size button ends up checked when NodeSizeGlobal is Segments,
                 ' Customers or Sales; any other value leaves all three unchecked.
-                Select Case Me.LayoutControl.NodeSizeGlobal
+                Select Case Me.mvarSegmentationControl.NodeSizeGlobal
                     Case Is = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Segments
                         Me.tbnNodesAsSegments.Checked = True
                     Case Is = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Customers
@@ -132,7 +132,7 @@ ILocalization, ILicense, IImageList, IColorSchema
                 End Select
             End If
 
-            Return Me.LayoutControl
+            Return Me.mvarSegmentationControl
         End Get
 
     End Property
@@ -154,7 +154,7 @@ ILocalization, ILicense, IImageList, IColorSchema
         End If
         ' The three lists are cleared before the selections are re-read, so repeated calls rebuild
         ' them from the current selections only.
-        Me.mvarSAData.Rows.Clear()
+        Me.mvarSAData.MemberData.Clear()
         Me.mvarSAData.Measures.Clear()
         Me.mvarSAData.Filters.Clear()
         Me.RowData.UpdateSelections()

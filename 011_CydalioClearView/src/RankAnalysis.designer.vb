@@ -335,26 +335,26 @@ Partial Class RankAnalysis
         '
         Me.SmartPanelViewer1.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SmartPanelViewer1.ColorSchema = CType(4, Cydalio.Common.Constants.ColorSchemaEnum)
-        Me.SmartPanelViewer1.ContentMarginBottom = 0
-        Me.SmartPanelViewer1.ContentMarginLeft = 0
-        Me.SmartPanelViewer1.ContentMarginRight = 0
-        Me.SmartPanelViewer1.ContentMarginTop = 0
+        Me.SmartPanelViewer1.ControlBottomOffset = 0
+        Me.SmartPanelViewer1.ControlLeftOffset = 0
+        Me.SmartPanelViewer1.ControlRightOffset = 0
+        Me.SmartPanelViewer1.ControlTopOffset = 0
         Me.SmartPanelViewer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SmartPanelViewer1.Draggable = False
         Me.SmartPanelViewer1.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
-        Me.SmartPanelViewer1.Key = "_F5D3EC6-C909-48E6-BE54-326D2C7D179"
-        Me.SmartPanelViewer1.LayoutIndex = 0
+        Me.SmartPanelViewer1.ID = "_F5D3EC6-C909-48E6-BE54-326D2C7D179"
+        Me.SmartPanelViewer1.Index = 0
         Me.SmartPanelViewer1.Location = New System.Drawing.Point(0, 20)
         Me.SmartPanelViewer1.Name = "SmartPanelViewer1"
         Me.SmartPanelViewer1.PanelDirection = CType(0, Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum)
-        Me.SmartPanelViewer1.PanelSplitterPercent = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SmartPanelViewer1.ShowBorder = False
+        Me.SmartPanelViewer1.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SmartPanelViewer1.DrawBorder = False
         Me.SmartPanelViewer1.Size = New System.Drawing.Size(197, 423)
         Me.SmartPanelViewer1.SmartPanelGrouper = Nothing
         Me.SmartPanelViewer1.SmartPanels.Add(Me.SPTrendDataGrid)
         Me.SmartPanelViewer1.SmartPanels.Add(Me.SPRankBehaviourGrid)
         Me.SmartPanelViewer1.SmartPanels.Add(Me.SPRankTrendGrid)
-        Me.SmartPanelViewer1.Spacing = 4
+        Me.SmartPanelViewer1.SplitterbarSize = 4
         Me.SmartPanelViewer1.TabIndex = 0
         Me.SmartPanelViewer1.Text = "SmartPanelViewer1"
         '
@@ -385,22 +385,22 @@ Partial Class RankAnalysis
         '
         'CPHTrendDataGrid
         '
-        Me.CPHTrendDataGrid.BackColor = System.Drawing.Color.Transparent
+        Me.CPHTrendDataGrid.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHTrendDataGrid.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHTrendDataGrid.Bounds = New System.Drawing.Rectangle(0, 0, 197, 21)
+        Me.CPHTrendDataGrid.DrawBounds = New System.Drawing.Rectangle(0, 0, 197, 21)
         Me.CPHTrendDataGrid.Description = ""
         Me.CPHTrendDataGrid.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHTrendDataGrid.ForeColor = System.Drawing.Color.Black
         Me.CPHTrendDataGrid.Image = Nothing
         Me.CPHTrendDataGrid.ImageList = Nothing
         Me.CPHTrendDataGrid.ImageVisible = True
-        Me.CPHTrendDataGrid.Margin = 0
+        Me.CPHTrendDataGrid.Indent = 0
         Me.CPHTrendDataGrid.ShowCloseButton = False
         Me.CPHTrendDataGrid.ShowMenuButton = False
         Me.CPHTrendDataGrid.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHTrendDataGrid.Tag = Nothing
         Me.CPHTrendDataGrid.Text = "Data Trend"
-        Me.CPHTrendDataGrid.ToolTipText = ""
+        Me.CPHTrendDataGrid.ToolTip = ""
         '
         'SPRankBehaviourGrid
         '
@@ -429,22 +429,22 @@ Partial Class RankAnalysis
         '
         'CPHRankBehaviourGrid
         '
-        Me.CPHRankBehaviourGrid.BackColor = System.Drawing.Color.Transparent
+        Me.CPHRankBehaviourGrid.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHRankBehaviourGrid.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHRankBehaviourGrid.Bounds = New System.Drawing.Rectangle(0, 0, 197, 21)
+        Me.CPHRankBehaviourGrid.DrawBounds = New System.Drawing.Rectangle(0, 0, 197, 21)
         Me.CPHRankBehaviourGrid.Description = ""
         Me.CPHRankBehaviourGrid.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHRankBehaviourGrid.ForeColor = System.Drawing.Color.Black
         Me.CPHRankBehaviourGrid.Image = Nothing
         Me.CPHRankBehaviourGrid.ImageList = Nothing
         Me.CPHRankBehaviourGrid.ImageVisible = True
-        Me.CPHRankBehaviourGrid.Margin = 0
+        Me.CPHRankBehaviourGrid.Indent = 0
         Me.CPHRankBehaviourGrid.ShowCloseButton = False
         Me.CPHRankBehaviourGrid.ShowMenuButton = False
         Me.CPHRankBehaviourGrid.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHRankBehaviourGrid.Tag = Nothing
         Me.CPHRankBehaviourGrid.Text = "Rank Behaviour"
-        Me.CPHRankBehaviourGrid.ToolTipText = ""
+        Me.CPHRankBehaviourGrid.ToolTip = ""
         '
         'SPRankTrendGrid
         '
@@ -473,22 +473,22 @@ Partial Class RankAnalysis
         '
         'CPHRankTrendGrid
         '
-        Me.CPHRankTrendGrid.BackColor = System.Drawing.Color.Transparent
+        Me.CPHRankTrendGrid.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHRankTrendGrid.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHRankTrendGrid.Bounds = New System.Drawing.Rectangle(0, 0, 197, 21)
+        Me.CPHRankTrendGrid.DrawBounds = New System.Drawing.Rectangle(0, 0, 197, 21)
         Me.CPHRankTrendGrid.Description = ""
         Me.CPHRankTrendGrid.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHRankTrendGrid.ForeColor = System.Drawing.Color.Black
         Me.CPHRankTrendGrid.Image = Nothing
         Me.CPHRankTrendGrid.ImageList = Nothing
         Me.CPHRankTrendGrid.ImageVisible = True
-        Me.CPHRankTrendGrid.Margin = 0
+        Me.CPHRankTrendGrid.Indent = 0
         Me.CPHRankTrendGrid.ShowCloseButton = False
         Me.CPHRankTrendGrid.ShowMenuButton = False
         Me.CPHRankTrendGrid.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHRankTrendGrid.Tag = Nothing
         Me.CPHRankTrendGrid.Text = "Rank Trend"
-        Me.CPHRankTrendGrid.ToolTipText = ""
+        Me.CPHRankTrendGrid.ToolTip = ""
         '
         'TabMain
         '
@@ -543,22 +543,22 @@ Partial Class RankAnalysis
         '
         'CPHDistribution
         '
-        Me.CPHDistribution.BackColor = System.Drawing.Color.Transparent
+        Me.CPHDistribution.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHDistribution.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHDistribution.Bounds = New System.Drawing.Rectangle(0, 0, 540, 21)
+        Me.CPHDistribution.DrawBounds = New System.Drawing.Rectangle(0, 0, 540, 21)
         Me.CPHDistribution.Description = ""
         Me.CPHDistribution.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHDistribution.ForeColor = System.Drawing.Color.Black
         Me.CPHDistribution.Image = Nothing
         Me.CPHDistribution.ImageList = Nothing
         Me.CPHDistribution.ImageVisible = True
-        Me.CPHDistribution.Margin = 3
+        Me.CPHDistribution.Indent = 3
         Me.CPHDistribution.ShowCloseButton = False
         Me.CPHDistribution.ShowMenuButton = False
         Me.CPHDistribution.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHDistribution.Tag = Nothing
         Me.CPHDistribution.Text = "Distribution"
-        Me.CPHDistribution.ToolTipText = ""
+        Me.CPHDistribution.ToolTip = ""
         '
         'TPStatistics
         '
@@ -597,22 +597,22 @@ Partial Class RankAnalysis
         '
         'CPHStatistics
         '
-        Me.CPHStatistics.BackColor = System.Drawing.Color.Transparent
+        Me.CPHStatistics.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHStatistics.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHStatistics.Bounds = New System.Drawing.Rectangle(0, 0, 540, 21)
+        Me.CPHStatistics.DrawBounds = New System.Drawing.Rectangle(0, 0, 540, 21)
         Me.CPHStatistics.Description = ""
         Me.CPHStatistics.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHStatistics.ForeColor = System.Drawing.Color.Black
         Me.CPHStatistics.Image = Nothing
         Me.CPHStatistics.ImageList = Nothing
         Me.CPHStatistics.ImageVisible = True
-        Me.CPHStatistics.Margin = 3
+        Me.CPHStatistics.Indent = 3
         Me.CPHStatistics.ShowCloseButton = False
         Me.CPHStatistics.ShowMenuButton = False
         Me.CPHStatistics.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHStatistics.Tag = Nothing
         Me.CPHStatistics.Text = "Statistics"
-        Me.CPHStatistics.ToolTipText = ""
+        Me.CPHStatistics.ToolTip = ""
         '
         'TPCurrentMember
         '
@@ -627,45 +627,45 @@ Partial Class RankAnalysis
         '
         Me.SPGCurrentMember.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPGCurrentMember.ColorSchema = CType(4, Cydalio.Common.Constants.ColorSchemaEnum)
-        Me.SPGCurrentMember.ContentMarginBottom = 0
-        Me.SPGCurrentMember.ContentMarginLeft = 0
-        Me.SPGCurrentMember.ContentMarginRight = 0
-        Me.SPGCurrentMember.ContentMarginTop = 0
+        Me.SPGCurrentMember.ControlBottomOffset = 0
+        Me.SPGCurrentMember.ControlLeftOffset = 0
+        Me.SPGCurrentMember.ControlRightOffset = 0
+        Me.SPGCurrentMember.ControlTopOffset = 0
         Me.SPGCurrentMember.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPGCurrentMember.Draggable = False
         Me.SPGCurrentMember.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPGCurrentMember.Location = New System.Drawing.Point(0, 0)
         Me.SPGCurrentMember.Name = "SPGCurrentMember"
         Me.SPGCurrentMember.PanelDirection = CType(0, Cydalio.Win.Controls.SmartPanelGrouper.PanelDirectionEnum)
-        Me.SPGCurrentMember.ShowBorder = False
+        Me.SPGCurrentMember.DrawBorder = False
         Me.SPGCurrentMember.Size = New System.Drawing.Size(540, 442)
-        Me.SPGCurrentMember.SmartPanelViewers.Add(Me.SPVDataTrend)
-        Me.SPGCurrentMember.SmartPanelViewers.Add(Me.SPVRankTrend)
-        Me.SPGCurrentMember.Spacing = 4
+        Me.SPGCurrentMember.SmartPanelGroups.Add(Me.SPVDataTrend)
+        Me.SPGCurrentMember.SmartPanelGroups.Add(Me.SPVRankTrend)
+        Me.SPGCurrentMember.SplitterbarSize = 4
         Me.SPGCurrentMember.TabIndex = 0
         '
         'SPVDataTrend
         '
         Me.SPVDataTrend.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPVDataTrend.ColorSchema = CType(4, Cydalio.Common.Constants.ColorSchemaEnum)
-        Me.SPVDataTrend.ContentMarginBottom = 0
-        Me.SPVDataTrend.ContentMarginLeft = 0
-        Me.SPVDataTrend.ContentMarginRight = 0
-        Me.SPVDataTrend.ContentMarginTop = 0
+        Me.SPVDataTrend.ControlBottomOffset = 0
+        Me.SPVDataTrend.ControlLeftOffset = 0
+        Me.SPVDataTrend.ControlRightOffset = 0
+        Me.SPVDataTrend.ControlTopOffset = 0
         Me.SPVDataTrend.Draggable = False
         Me.SPVDataTrend.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
-        Me.SPVDataTrend.Key = "_3C7DCE8-EEB3-49AB-B785-842CE827EB5"
-        Me.SPVDataTrend.LayoutIndex = 0
+        Me.SPVDataTrend.ID = "_3C7DCE8-EEB3-49AB-B785-842CE827EB5"
+        Me.SPVDataTrend.Index = 0
         Me.SPVDataTrend.Location = New System.Drawing.Point(0, 0)
         Me.SPVDataTrend.Name = "SPVDataTrend"
         Me.SPVDataTrend.PanelDirection = CType(1, Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum)
-        Me.SPVDataTrend.PanelSplitterPercent = New Decimal(New Integer() {500, 0, 0, 65536})
-        Me.SPVDataTrend.ShowBorder = False
+        Me.SPVDataTrend.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVDataTrend.DrawBorder = False
         Me.SPVDataTrend.Size = New System.Drawing.Size(540, 219)
         Me.SPVDataTrend.SmartPanelGrouper = Me.SPGCurrentMember
         Me.SPVDataTrend.SmartPanels.Add(Me.SPRankDistribution)
         Me.SPVDataTrend.SmartPanels.Add(Me.SPTrendDataGraph)
-        Me.SPVDataTrend.Spacing = 4
+        Me.SPVDataTrend.SplitterbarSize = 4
         Me.SPVDataTrend.TabIndex = 0
         Me.SPVDataTrend.Text = "SmartPanelViewer1"
         '
@@ -696,22 +696,22 @@ Partial Class RankAnalysis
         '
         'CPHRankDistribution
         '
-        Me.CPHRankDistribution.BackColor = System.Drawing.Color.Transparent
+        Me.CPHRankDistribution.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHRankDistribution.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHRankDistribution.Bounds = New System.Drawing.Rectangle(0, 0, 268, 21)
+        Me.CPHRankDistribution.DrawBounds = New System.Drawing.Rectangle(0, 0, 268, 21)
         Me.CPHRankDistribution.Description = ""
         Me.CPHRankDistribution.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHRankDistribution.ForeColor = System.Drawing.Color.Black
         Me.CPHRankDistribution.Image = Nothing
         Me.CPHRankDistribution.ImageList = Nothing
         Me.CPHRankDistribution.ImageVisible = True
-        Me.CPHRankDistribution.Margin = 3
+        Me.CPHRankDistribution.Indent = 3
         Me.CPHRankDistribution.ShowCloseButton = False
         Me.CPHRankDistribution.ShowMenuButton = False
         Me.CPHRankDistribution.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHRankDistribution.Tag = Nothing
         Me.CPHRankDistribution.Text = "Rank Distribution"
-        Me.CPHRankDistribution.ToolTipText = ""
+        Me.CPHRankDistribution.ToolTip = ""
         '
         'SPTrendDataGraph
         '
@@ -740,45 +740,45 @@ Partial Class RankAnalysis
         '
         'CPHTrendDataGraph
         '
-        Me.CPHTrendDataGraph.BackColor = System.Drawing.Color.Transparent
+        Me.CPHTrendDataGraph.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHTrendDataGraph.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHTrendDataGraph.Bounds = New System.Drawing.Rectangle(0, 0, 268, 21)
+        Me.CPHTrendDataGraph.DrawBounds = New System.Drawing.Rectangle(0, 0, 268, 21)
         Me.CPHTrendDataGraph.Description = ""
         Me.CPHTrendDataGraph.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHTrendDataGraph.ForeColor = System.Drawing.Color.Black
         Me.CPHTrendDataGraph.Image = Nothing
         Me.CPHTrendDataGraph.ImageList = Nothing
         Me.CPHTrendDataGraph.ImageVisible = True
-        Me.CPHTrendDataGraph.Margin = 0
+        Me.CPHTrendDataGraph.Indent = 0
         Me.CPHTrendDataGraph.ShowCloseButton = False
         Me.CPHTrendDataGraph.ShowMenuButton = False
         Me.CPHTrendDataGraph.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHTrendDataGraph.Tag = Nothing
         Me.CPHTrendDataGraph.Text = "Data Trend"
-        Me.CPHTrendDataGraph.ToolTipText = ""
+        Me.CPHTrendDataGraph.ToolTip = ""
         '
         'SPVRankTrend
         '
         Me.SPVRankTrend.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPVRankTrend.ColorSchema = CType(4, Cydalio.Common.Constants.ColorSchemaEnum)
-        Me.SPVRankTrend.ContentMarginBottom = 0
-        Me.SPVRankTrend.ContentMarginLeft = 0
-        Me.SPVRankTrend.ContentMarginRight = 0
-        Me.SPVRankTrend.ContentMarginTop = 0
+        Me.SPVRankTrend.ControlBottomOffset = 0
+        Me.SPVRankTrend.ControlLeftOffset = 0
+        Me.SPVRankTrend.ControlRightOffset = 0
+        Me.SPVRankTrend.ControlTopOffset = 0
         Me.SPVRankTrend.Draggable = False
         Me.SPVRankTrend.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
-        Me.SPVRankTrend.Key = "_5AF67A7-35D8-4C30-A1E5-7B7AB63C003"
-        Me.SPVRankTrend.LayoutIndex = 0
+        Me.SPVRankTrend.ID = "_5AF67A7-35D8-4C30-A1E5-7B7AB63C003"
+        Me.SPVRankTrend.Index = 0
         Me.SPVRankTrend.Location = New System.Drawing.Point(0, 223)
         Me.SPVRankTrend.Name = "SPVRankTrend"
         Me.SPVRankTrend.PanelDirection = CType(1, Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum)
-        Me.SPVRankTrend.PanelSplitterPercent = New Decimal(New Integer() {500, 0, 0, 65536})
-        Me.SPVRankTrend.ShowBorder = False
+        Me.SPVRankTrend.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPVRankTrend.DrawBorder = False
         Me.SPVRankTrend.Size = New System.Drawing.Size(540, 219)
         Me.SPVRankTrend.SmartPanelGrouper = Me.SPGCurrentMember
         Me.SPVRankTrend.SmartPanels.Add(Me.SPRankBehaviourGraph)
         Me.SPVRankTrend.SmartPanels.Add(Me.SPRankTrendGraph)
-        Me.SPVRankTrend.Spacing = 4
+        Me.SPVRankTrend.SplitterbarSize = 4
         Me.SPVRankTrend.TabIndex = 2
         Me.SPVRankTrend.Text = "SmartPanelViewer2"
         '
@@ -809,22 +809,22 @@ Partial Class RankAnalysis
         '
         'CPHRankBehaviourGraph
         '
-        Me.CPHRankBehaviourGraph.BackColor = System.Drawing.Color.Transparent
+        Me.CPHRankBehaviourGraph.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHRankBehaviourGraph.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHRankBehaviourGraph.Bounds = New System.Drawing.Rectangle(0, 0, 268, 21)
+        Me.CPHRankBehaviourGraph.DrawBounds = New System.Drawing.Rectangle(0, 0, 268, 21)
         Me.CPHRankBehaviourGraph.Description = ""
         Me.CPHRankBehaviourGraph.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHRankBehaviourGraph.ForeColor = System.Drawing.Color.Black
         Me.CPHRankBehaviourGraph.Image = Nothing
         Me.CPHRankBehaviourGraph.ImageList = Nothing
         Me.CPHRankBehaviourGraph.ImageVisible = True
-        Me.CPHRankBehaviourGraph.Margin = 0
+        Me.CPHRankBehaviourGraph.Indent = 0
         Me.CPHRankBehaviourGraph.ShowCloseButton = False
         Me.CPHRankBehaviourGraph.ShowMenuButton = False
         Me.CPHRankBehaviourGraph.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHRankBehaviourGraph.Tag = Nothing
         Me.CPHRankBehaviourGraph.Text = "Rank Behaviour"
-        Me.CPHRankBehaviourGraph.ToolTipText = ""
+        Me.CPHRankBehaviourGraph.ToolTip = ""
         '
         'SPRankTrendGraph
         '
@@ -853,22 +853,22 @@ Partial Class RankAnalysis
         '
         'CPHRankTrendGraph
         '
-        Me.CPHRankTrendGraph.BackColor = System.Drawing.Color.Transparent
+        Me.CPHRankTrendGraph.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHRankTrendGraph.BackColor2 = System.Drawing.Color.Transparent
-        Me.CPHRankTrendGraph.Bounds = New System.Drawing.Rectangle(0, 0, 268, 21)
+        Me.CPHRankTrendGraph.DrawBounds = New System.Drawing.Rectangle(0, 0, 268, 21)
         Me.CPHRankTrendGraph.Description = ""
         Me.CPHRankTrendGraph.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHRankTrendGraph.ForeColor = System.Drawing.Color.Black
         Me.CPHRankTrendGraph.Image = Nothing
         Me.CPHRankTrendGraph.ImageList = Nothing
         Me.CPHRankTrendGraph.ImageVisible = True
-        Me.CPHRankTrendGraph.Margin = 3
+        Me.CPHRankTrendGraph.Indent = 3
         Me.CPHRankTrendGraph.ShowCloseButton = False
         Me.CPHRankTrendGraph.ShowMenuButton = False
         Me.CPHRankTrendGraph.SuperHeaderType = CType(16, Cydalio.Win.Controls.SuperHeaderTypeEnum)
         Me.CPHRankTrendGraph.Tag = Nothing
         Me.CPHRankTrendGraph.Text = "Rank Trend"
-        Me.CPHRankTrendGraph.ToolTipText = ""
+        Me.CPHRankTrendGraph.ToolTip = ""
         '
         'TPQuadrantGraph
         '
