@@ -485,6 +485,8 @@ Namespace C1.Win.C1Ribbon
         Public Property UseOffice2007Style As Boolean
         Public Property ColoredButton As ColoredButton
         Public Property VisibleInOffice2010Style As Boolean = True
+        ' The stand-in keeps the application menu shown while the ribbon is minimized.
+        Public Property VisibleWhenCollapsed As Boolean = True
         Public Property WordWrap As Boolean
         Public ReadOnly Property LeftPaneItems As RibbonItemCollection
             Get
