@@ -37,49 +37,49 @@ Partial Public Class DataRankAnalysis
                 mItemPages = New ListViewItem
                 ' A level takes its icon from its hierarchy rather than a fixed index, so
                 ' levels of different hierarchies can show different icons.
-                mItemPages.ImageIndex = CType(MyDataObject, Olap.Level).Hierarchy.ImageIndex
-                mItemPages.Text = CType(MyDataObject, Olap.Level).Caption
-                mItemPages.Tag = CType(MyDataObject, Olap.Level)
+                mItemPages.ImageIndex = CType(MyDataObject, Connectors.Olap.Level).Hierarchy.ImageIndex
+                mItemPages.Text = CType(MyDataObject, Connectors.Olap.Level).Caption
+                mItemPages.Tag = CType(MyDataObject, Connectors.Olap.Level)
                 mItemPages.Checked = True
                 Me.Items.Add(mItemPages)
 
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Member)
                 mItemColumns = New ListViewItem
                 mItemColumns.ImageIndex = 82
-                mItemColumns.Text = CType(MyDataObject, Olap.Member).Caption
-                mItemColumns.Tag = CType(MyDataObject, Olap.Member)
+                mItemColumns.Text = CType(MyDataObject, Connectors.Olap.Member).Caption
+                mItemColumns.Tag = CType(MyDataObject, Connectors.Olap.Member)
                 mItemColumns.Checked = True
                 Me.Items.Add(mItemColumns)
 
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.Measure)
                 mItemMeasures = New ListViewItem
                 mItemMeasures.ImageIndex = 77
-                mItemMeasures.Text = CType(MyDataObject, Olap.Measure).Caption
-                mItemMeasures.Tag = CType(MyDataObject, Olap.Measure)
+                mItemMeasures.Text = CType(MyDataObject, Connectors.Olap.Measure).Caption
+                mItemMeasures.Tag = CType(MyDataObject, Connectors.Olap.Measure)
                 mItemMeasures.Checked = True
                 Me.Items.Add(mItemMeasures)
 
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CVMember)
                 mItemRows = New ListViewItem
                 mItemRows.ImageIndex = 84
-                mItemRows.Text = CType(MyDataObject, Olap.CVMember).Caption
-                mItemRows.Tag = CType(MyDataObject, Olap.CVMember)
+                mItemRows.Text = CType(MyDataObject, Connectors.Olap.CVMember).Caption
+                mItemRows.Tag = CType(MyDataObject, Connectors.Olap.CVMember)
                 mItemRows.Checked = True
                 Me.Items.Add(mItemRows)
 
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CVRangeMember)
                 mRangeMembers = New ListViewItem
                 mRangeMembers.ImageIndex = 89
-                mRangeMembers.Text = CType(MyDataObject, Olap.CVRangeMember).Caption
-                mRangeMembers.Tag = CType(MyDataObject, Olap.CVRangeMember)
+                mRangeMembers.Text = CType(MyDataObject, Connectors.Olap.CVRangeMember).Caption
+                mRangeMembers.Tag = CType(MyDataObject, Connectors.Olap.CVRangeMember)
                 mRangeMembers.Checked = True
                 Me.Items.Add(mRangeMembers)
 
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.CVTimeMember)
                 mItemTime = New ListViewItem
                 mItemTime.ImageIndex = 84
-                mItemTime.Text = CType(MyDataObject, Olap.CVTimeMember).Caption
-                mItemTime.Tag = CType(MyDataObject, Olap.CVTimeMember)
+                mItemTime.Text = CType(MyDataObject, Connectors.Olap.CVTimeMember).Caption
+                mItemTime.Tag = CType(MyDataObject, Connectors.Olap.CVTimeMember)
                 mItemTime.Checked = True
                 Me.Items.Add(mItemTime)
 
@@ -90,7 +90,7 @@ Partial Public Class DataRankAnalysis
                 ' Shares index 84 with CVMember and CVTimeMember, so these three kinds look
                 ' the same in the list.
                 mItemCalculatedMember.ImageIndex = 84
-                mItemCalculatedMember.Text = CType(MyDataObject, Olap.CalculatedMember).Name
+                mItemCalculatedMember.Text = CType(MyDataObject, Connectors.Olap.CalculatedMember).Name
                 mItemCalculatedMember.Tag = MyDataObject
                 mItemCalculatedMember.Checked = True
                 Me.Items.Add(mItemCalculatedMember)
@@ -99,7 +99,7 @@ Partial Public Class DataRankAnalysis
                 mItemCalculatedSet = New ListViewItem
                 ' Shares index 90 with NamedSet.
                 mItemCalculatedSet.ImageIndex = 90
-                mItemCalculatedSet.Text = CType(MyDataObject, Olap.CalculatedSet).Name
+                mItemCalculatedSet.Text = CType(MyDataObject, Connectors.Olap.CalculatedSet).Name
                 mItemCalculatedSet.Tag = MyDataObject
                 mItemCalculatedSet.Checked = True
                 Me.Items.Add(mItemCalculatedSet)
@@ -107,7 +107,7 @@ Partial Public Class DataRankAnalysis
             Case MyDataObject.GetType Is GetType(Cydalio.Connectors.Olap.NamedSet)
                 mNamedSets = New ListViewItem
                 mNamedSets.ImageIndex = 90
-                mNamedSets.Text = CType(MyDataObject, Olap.NamedSet).Name
+                mNamedSets.Text = CType(MyDataObject, Connectors.Olap.NamedSet).Name
                 mNamedSets.Tag = MyDataObject
                 mNamedSets.Checked = True
                 Me.Items.Add(mNamedSets)
@@ -116,7 +116,7 @@ Partial Public Class DataRankAnalysis
 
         ' Runs once per call, whether or not an item was added. mvarOwner must be set before
         ' AddItem is called, because it is used here without a Nothing check.
-        mvarOwner.UpdateData(blnRefresh:=False)
+        mvarOwner.UpdateData(Myrecord:=False)
     End Sub
 
 #End Region

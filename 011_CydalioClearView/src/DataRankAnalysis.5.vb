@@ -33,7 +33,7 @@ Partial Class DataRankAnalysis
 
 #Region " MenuItem Click Events "
 
-    Private Sub OnMenuDelete(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDelete(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDelete.Click
 
         Me.BeginUpdate()
 
@@ -60,7 +60,7 @@ Partial Class DataRankAnalysis
 
     End Sub
 
-    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSelectAll.Click
 
         Try
             If Me.Items Is Nothing Then Exit Sub
@@ -75,11 +75,11 @@ Partial Class DataRankAnalysis
         End Try
     End Sub
 
-    Private Sub MenuMoveDown_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuMoveDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuMoveDown.Click
         MoveUpDown(False)
     End Sub
 
-    Private Sub MenuMoveUp_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuMoveUp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuMoveUp.Click
         MoveUpDown(True)
     End Sub
 
@@ -121,9 +121,9 @@ Partial Class DataRankAnalysis
     <Browsable(False)> _
     Public Property ColorSchema() As ColorSchemaEnum Implements IColorSchema.ColorSchema
         Get
-            ' The value always comes from ClearViewConfiguration, and assigning it has no
+            ' The value always comes from the owner (the designer the list belongs to), and assigning it has no
             ' effect.
-            Return ClearViewConfiguration.MenuItems.ColorSchema
+            Return CType(mvarOwner, IColorSchema).ColorSchema
         End Get
         Set(ByVal MyValue As ColorSchemaEnum)
 

@@ -30,6 +30,7 @@ Partial Public Class DataRankAnalysis
         mvarOwner = MyOwner
         mvarDataType = MyDataType
         Me.Font = New Font("Tahoma", 8, FontStyle.Regular, GraphicsUnit.Point)
+        InitialiseControlState()
     End Sub
 #End Region
 

@@ -12,14 +12,14 @@ Partial Public Class DialogLinkedParameters
 
         ' Add any initialization after the InitializeComponent() call.
         mvarCaller = MyCaller
-        ' MyCaller must not be Nothing, because its images and repository are read from here on.
+        ' MyCaller must not be Nothing, because its images and icon are read from here on.
         tvParameters.ImageList = mvarCaller.ImageList16
         tvParameters.Parent = SPAvailable
         lvDependents.SmallImageList = mvarCaller.ImageList16
         lvDependents.Parent = SPDependent
         mvarReferenceParameter = Nothing
         lvDependents.View = View.Details
-        Me.Icon = mvarCaller.Repository.AppIcon
+        Me.Icon = CType(mvarCaller, Form).Icon
         ' The form receives key events before the focused control does.
         Me.KeyPreview = True
         Try

@@ -10,8 +10,8 @@ Partial Public Class DialogLinkedParameters
 
 		Dim mvarParameter As PivotParameter
 
-		bButtonAdd.Enabled = False
-		bButtonRemove.Enabled = False
+		ButtonAdd.Enabled = False
+		ButtonDelete.Enabled = False
 
 		If mvarSelectedNode IsNot Nothing AndAlso mvarSelectedNode.Tag IsNot Nothing Then
 			' The exact-type check means a Tag whose runtime type derives from PivotParameter does
@@ -21,19 +21,19 @@ Partial Public Class DialogLinkedParameters
 				' The reference parameter is matched by Name and can never be added as a link to
 				' itself.
 				If Not (mvarParameter.Name = mvarReferenceParameter.Name) Then
-					bButtonAdd.Enabled = Not ParameterAlreadyLinked(mvarParameter.Name)
+					ButtonAdd.Enabled = Not ParameterAlreadyLinked(mvarParameter.Name)
 				End If
 			End If
 		End If
 
 		If mvarSelectedList IsNot Nothing AndAlso mvarSelectedList.Tag IsNot Nothing Then
 			If mvarSelectedList.Tag.GetType Is GetType(PivotParameter) Then
-				bButtonRemove.Enabled = True
+				ButtonDelete.Enabled = True
 			End If
 		End If
 
         ' OK stays disabled until the list holds at least one item.
-        bButtonOk.Enabled = lvList.Items.Count > 0
+        ButtonOK.Enabled = lvDependents.Items.Count > 0
 
     End Sub
 
@@ -63,22 +63,22 @@ Partial Public Class DialogLinkedParameters
 
 			If mvarDocument Is Nothing Then Exit Sub
 
-		tParameters.BeginUpdate()
-		tParameters.Nodes.Clear()
+		tvParameters.BeginUpdate()
+		tvParameters.Nodes.Clear()
 
 		Try
 
 			mvarSheetNode = New TreeNode("Sheets", 9, 9)
-			mvarSheetNode.Tag = mvarDocument.MySheets
+			mvarSheetNode.Tag = mvarDocument.CVReportSheets
 
-			For Each mvarSheet In mvarDocument.MySheets
+			For Each mvarSheet In mvarDocument.CVReportSheets
 
-				mvarNode3 = New TreeNode(mvarSheet.mySheet, 9, 9)
+				mvarNode3 = New TreeNode(mvarSheet.Text, 9, 9)
 				mvarNode2 = New TreeNode("Panels", 9, 9)
 
-				If mvarSheet.MyPanelContainer.MySinglePanel IsNot Nothing AndAlso mvarSheet.MyPanelContainer.MySinglePanel.Count > 0 Then
+				If mvarSheet.MainPanel.SmartPanelGroups IsNot Nothing AndAlso mvarSheet.MainPanel.SmartPanelGroups.Count > 0 Then
 
-					For Each mvarPanelNode In mvarSheet.MyPanelContainer.MySinglePanel
+					For Each mvarPanelNode In mvarSheet.MainPanel.SmartPanelGroups
 
 						If mvarPanelNode.SmartPanels IsNot Nothing AndAlso mvarPanelNode.SmartPanels.Count > 0 Then
 
@@ -86,19 +86,19 @@ Partial Public Class DialogLinkedParameters
 
 								mvarPanelRootNode = New TreeNode(mvarPanel.myID.ToString(), 9, 9)
 
-								If mvarPanel.MyViewer.Count > 0 Then
+								If mvarPanel.Controls.Count > 0 Then
 
 									' Only the first viewer of each panel is asked for parameters,
 									' and only if its type implements IQuery.
-									mvarPanelType = mvarPanel.MyViewer.Item(0).GetType.GetInterface(GetType(IQuery).Name)
+									mvarPanelType = mvarPanel.Controls.Item(0).GetType.GetInterface(GetType(IQuery).Name)
 
 									If mvarPanelType IsNot Nothing AndAlso mvarPanelType.IsInterface Then
 
-										If DirectCast(mvarPanel.MyViewer.Item(0), IQuery).MyParameters.Count > 0 Then
+										If DirectCast(mvarPanel.Controls.Item(0), IQuery).PivotParameters.Count > 0 Then
 
-											For Each mvarParameter In DirectCast(mvarPanel.MyViewer.Item(0), IQuery).MyParameters
+											For Each mvarParameter In DirectCast(mvarPanel.Controls.Item(0), IQuery).PivotParameters
 
-												mvarDimensionNode = New TreeNode(mvarParameter.DescriptionEx)
+												mvarDimensionNode = New TreeNode(mvarParameter.Prompt)
 												mvarDimensionNode.Tag = mvarParameter
 												mvarDimensionNode.ImageIndex = 111
 												mvarDimensionNode.SelectedImageIndex = 111
@@ -108,7 +108,7 @@ Partial Public Class DialogLinkedParameters
 												' The reference is found by Name, so every panel
 												' parameter sharing that name gets the suffix.
 												If mvarParameter.Name = MyParameter.Name Then _
-												 mvarDimensionNode.Text = mvarParameter.DescriptionEx & " (Reference)"
+												 mvarDimensionNode.Text = mvarParameter.Prompt & " (Reference)"
 
 											Next
 
@@ -139,11 +139,11 @@ Partial Public Class DialogLinkedParameters
 			Next
 
 			If mvarSheetNode.Nodes.Count > 0 Then _
-			 tParameters.Nodes.Add(mvarSheetNode)
+			 tvParameters.Nodes.Add(mvarSheetNode)
 
-			If tParameters.Nodes.Count > 0 Then
+			If tvParameters.Nodes.Count > 0 Then
 				mvarSheetNode.ExpandAll()
-				tParameters.Focus()
+				tvParameters.Focus()
 			End If
 
 		Catch ex As Exception
@@ -151,26 +151,26 @@ Partial Public Class DialogLinkedParameters
 		End Try
 
 		' EndUpdate sits after the Try so the tree redraws even if building it throws.
-		tParameters.EndUpdate()
+		tvParameters.EndUpdate()
 
-		lvList.BeginUpdate()
-		lvList.Items.Clear()
+		lvDependents.BeginUpdate()
+		lvDependents.Items.Clear()
 
 		Try
 
-			If mvarDocument.MyLinkedParameters.Count > 0 Then
+			If mvarDocument.LinkedParameters.Count > 0 Then
 
-				For Each mvarLinkedParameter In mvarDocument.MyLinkedParameters
+				For Each mvarLinkedParameter In mvarDocument.LinkedParameters
 
 					' Only the entry whose Name matches the reference is used; linked names that
 					' GetParameter cannot resolve are skipped.
-					If MyParameter.Name = mvarLinkedParameter.Name Then
+					If MyParameter.Name = mvarLinkedParameter.ID Then
 
-						If mvarLinkedParameter.MyLinkedParameters.Count > 0 Then
+						If mvarLinkedParameter.LinkedParameters.Count > 0 Then
 
-							For Each mvarLinkedItem In mvarLinkedParameter.MyLinkedParameters
+							For Each mvarLinkedItem In mvarLinkedParameter.LinkedParameters
 
-								mvarLinkedPivotParameter = CType(mvarDocument.GetParameter(mvarLinkedItem.Name), PivotParameter)
+								mvarLinkedPivotParameter = CType(mvarDocument.GetParameter(mvarLinkedItem.ID), PivotParameter)
 
 								If mvarLinkedPivotParameter IsNot Nothing Then _
 								 AddLinkedParameter(mvarLinkedPivotParameter)
@@ -189,7 +189,7 @@ Partial Public Class DialogLinkedParameters
 
 		End Try
 
-		lvList.EndUpdate()
+		lvDependents.EndUpdate()
 
     End Sub
 
@@ -201,10 +201,10 @@ Partial Public Class DialogLinkedParameters
         ' Now add new ListItem here...
 		mvarListViewItem = New ListViewItem()
 		mvarListViewItem.ImageIndex = 111
-		mvarListViewItem.Text = MyParameter.DescriptionEx
+		mvarListViewItem.Text = MyParameter.Prompt
 		mvarListViewItem.Tag = MyParameter
 		mvarListViewItem.Checked = True
-		lvList.Items.Add(mvarListViewItem)
+		lvDependents.Items.Add(mvarListViewItem)
 
 	End Sub
 
@@ -214,17 +214,17 @@ Partial Public Class DialogLinkedParameters
 
 		' Clearing first means the result holds only what is listed now, rebuilt as new
 		' LinkedParameter objects by Name.
-		mySelectedLinkedParameters.Clear()
+		LinkedParameters.Clear()
 
 		Try
 
-			If lvList.Items.Count > 0 Then
+			If lvDependents.Items.Count > 0 Then
 
 				' Every listed item is collected, whether checked or not.
-				For Each mvarListViewItem In lvList.Items
+				For Each mvarListViewItem In lvDependents.Items
 
 					If mvarListViewItem.Tag IsNot Nothing AndAlso mvarListViewItem.Tag.GetType Is GetType(PivotParameter) Then
-						mySelectedLinkedParameters.Add(New LinkedParameter(DirectCast(mvarListViewItem.Tag, PivotParameter).Name))
+						LinkedParameters.Add(New LinkedParameter(DirectCast(mvarListViewItem.Tag, PivotParameter).Name))
 					End If
 
 				Next

@@ -21,7 +21,7 @@ Partial Public Class DialogLinkedParameters
                 ' This is an ordinal, case-sensitive comparison that keeps a parameter from being
                 ' linked to itself. If both names are Nothing, they count as equal and nothing is
                 ' added.
-                bNotUsed = Not String.Equals(aSelectedParameter.Name, Me.LinkedParameter.Name)
+                bNotUsed = Not String.Equals(aSelectedParameter.Name, Me.ReferenceParameter.Name)
                 If bNotUsed Then
                     Me.lvDependents.BeginUpdate()
                     Me.AddLinkedParameter(aSelectedParameter)
@@ -30,7 +30,7 @@ Partial Public Class DialogLinkedParameters
             End If
         End If
         ' The buttons are refreshed even when nothing was added.
-        Me.SetButtonsPanel()
+        Me.UpdateButtonStatus()
     End Sub
 
     Private Sub OnButtonDeleteLinkedParameter(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -60,7 +60,7 @@ Partial Public Class DialogLinkedParameters
         End Try
         Me.lvDependents.Refresh()
 
-        Me.SetButtonsPanel()
+        Me.UpdateButtonStatus()
     End Sub
 
 
@@ -80,7 +80,7 @@ Partial Public Class DialogLinkedParameters
             If bEscapeKey Then
                 Exit Sub
             End If
-            Me.OnButtonOKClick_Workflow(Nothing, EventArgs.Empty)
+            Me.OnButtonOkClick(Nothing, EventArgs.Empty)
             Exit Sub
         End If
         bEscapeKey = nKeypressed = System.Windows.Forms.Keys.Escape
@@ -125,28 +125,28 @@ Partial Public Class DialogLinkedParameters
         Me.mvarSelectedList = Nothing
         bSelectListNodeAsSelected = Me.lvDependents.Items Is Nothing
         If bSelectListNodeAsSelected Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
         bSelectListNodeAsSelected = Me.lvDependents.Items.Count <= 0
         If bSelectListNodeAsSelected Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
         aItem = Me.NodeHitTest(e.X, e.Y)
         bSelectListNodeAsSelected = aItem Is Nothing
         If bSelectListNodeAsSelected Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
         bSelectListNodeAsSelected = aItem.Tag Is Nothing
         If bSelectListNodeAsSelected Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
 
         Me.mvarSelectedList = aItem
-        Me.SetButtonsPanel()
+        Me.UpdateButtonStatus()
 
     End Sub
 
@@ -165,18 +165,18 @@ Partial Public Class DialogLinkedParameters
         Me.mvarSelectedNode = Nothing
         bNoNode = e.Node Is Nothing
         If bNoNode Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
         bNoNode = e.Node.Tag Is Nothing
         If bNoNode Then
-            Me.SetButtonsPanel()
+            Me.UpdateButtonStatus()
             Exit Sub
         End If
         ' This sets the visible tree selection to match mvarSelectedNode.
         Me.tvParameters.SelectedNode = e.Node
         Me.mvarSelectedNode = e.Node
-        Me.SetButtonsPanel()
+        Me.UpdateButtonStatus()
     End Sub
 
 End Class

@@ -35,19 +35,19 @@ Partial Public Class DataRankAnalysis
 #End Region
 
 #Region "Event Subs"
-    Private Sub DataOlapReport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DataOlapReport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         'Process control key
         Select Case e.KeyCode
             Case Keys.Delete
                 ' The menu handler gets Nothing as sender, so it must not depend on sender being a
                 ' menu item.
-                mnuDelete_Click(Nothing, EventArgs.Empty)
+                OnMenuDelete(Nothing, EventArgs.Empty)
         End Select
 
     End Sub
 
-    Private Sub DataOlapReport_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub DataOlapReport_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragOver
 
         Dim OlapObjects As String()
         Dim DraggedNodeType As String
@@ -92,7 +92,7 @@ Partial Public Class DataRankAnalysis
 
     End Sub
 
-    Private Sub DataOlapReport_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub DataOlapReport_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MyBase.DragDrop
 
         Dim mvarNewItem As Object
 
