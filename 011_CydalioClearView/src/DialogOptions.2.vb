@@ -56,13 +56,13 @@ Partial Public Class DialogOptions
 
 #Region " Button Events "
 
-    Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         ' Cleared before closing so DialogOk reads False after a cancel, whatever it held before.
         mvarDialogOk = False
         Me.Close()
     End Sub
 
-    Protected Sub OnButtonHelpClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Protected Sub OnButtonHelpClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonHelp.Click
     End Sub
 
 #End Region

@@ -1,3 +1,4 @@
+' Left out (README): written for another options dialog (colour scheduler combo, quick access, group labels, tab scroll buttons, itm*/rad* controls that no designer of this form creates); the dialog's own OK handler is in DialogOptions.Gaps.vb.
 Imports System.Windows.Forms
 Imports C1.Win.C1Command
 Imports Cydalio.Common

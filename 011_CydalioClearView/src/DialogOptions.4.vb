@@ -18,7 +18,7 @@ Partial Public Class DialogOptions
     ''' Each of Return, F1 and Escape triggers at most one action. Every other key falls through and
     ''' is ignored.
     ''' </summary>
-    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Dim KeyCode As Keys = e.KeyCode
         Dim CtrlDown As Boolean
@@ -32,12 +32,12 @@ Partial Public Class DialogOptions
             If ButtonOK.Enabled Then
                 ' The click handlers receive Nothing as sender and EventArgs.Empty, so they must
                 ' not depend on either argument.
-                btnOK_Click(Nothing, EventArgs.Empty)
+                OnButtonOkClick(Nothing, EventArgs.Empty)
             End If
         ElseIf KeyCode = System.Windows.Forms.Keys.F1 Then
-            btnHelp_Click(Nothing, EventArgs.Empty)
+            OnButtonHelpClick(Nothing, EventArgs.Empty)
         ElseIf CtrlDown Then
-            btnCancel_Click(Nothing, EventArgs.Empty)
+            OnButtonCancelClick(Nothing, EventArgs.Empty)
         End If
 
     End Sub
