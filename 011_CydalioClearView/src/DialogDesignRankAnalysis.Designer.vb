@@ -261,21 +261,21 @@ Partial Class DialogDesignRankAnalysis
         '
         Me.SPRowData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPRowData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPRowData.ContentMarginBottom = 0
-        Me.SPRowData.ContentMarginLeft = 0
-        Me.SPRowData.ContentMarginRight = 0
-        Me.SPRowData.ContentMarginTop = 0
+        Me.SPRowData.ControlBottomOffset = 0
+        Me.SPRowData.ControlLeftOffset = 0
+        Me.SPRowData.ControlRightOffset = 0
+        Me.SPRowData.ControlTopOffset = 0
         Me.SPRowData.CPHeaders.Add(Me.HeaderMembersData)
         Me.SPRowData.DrawBorder = False
-        Me.SPRowData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPRowData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPRowData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPRowData.HeaderVisible = True
+        Me.SPRowData.ShowHeaders = True
         Me.SPRowData.Index = 0
         Me.SPRowData.Location = New System.Drawing.Point(0, 0)
         Me.SPRowData.Name = "SPRowData"
         Me.SPRowData.NoDataText = ""
         Me.SPRowData.PanelId = "_75220FA-3628-4537-B79F-929A5FAFF79"
-        Me.SPRowData.Percentage = New Decimal(New Integer() {3339, 0, 0, 131072})
+        Me.SPRowData.PanelPercent = New Decimal(New Integer() {3339, 0, 0, 131072})
         Me.SPRowData.Resizable = True
         Me.SPRowData.ShowSplitter = False
         Me.SPRowData.Size = New System.Drawing.Size(195, 271)
@@ -305,21 +305,21 @@ Partial Class DialogDesignRankAnalysis
         '
         Me.SPMeasureData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPMeasureData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPMeasureData.ContentMarginBottom = 0
-        Me.SPMeasureData.ContentMarginLeft = 0
-        Me.SPMeasureData.ContentMarginRight = 0
-        Me.SPMeasureData.ContentMarginTop = 0
+        Me.SPMeasureData.ControlBottomOffset = 0
+        Me.SPMeasureData.ControlLeftOffset = 0
+        Me.SPMeasureData.ControlRightOffset = 0
+        Me.SPMeasureData.ControlTopOffset = 0
         Me.SPMeasureData.CPHeaders.Add(Me.HeaderMeasureData)
         Me.SPMeasureData.DrawBorder = False
-        Me.SPMeasureData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPMeasureData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPMeasureData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPMeasureData.HeaderVisible = True
+        Me.SPMeasureData.ShowHeaders = True
         Me.SPMeasureData.Index = 0
         Me.SPMeasureData.Location = New System.Drawing.Point(199, 0)
         Me.SPMeasureData.Name = "SPMeasureData"
         Me.SPMeasureData.NoDataText = ""
         Me.SPMeasureData.PanelId = "_E18F9F7-094F-4A24-8505-66DFBCD9675"
-        Me.SPMeasureData.Percentage = New Decimal(New Integer() {3339, 0, 0, 131072})
+        Me.SPMeasureData.PanelPercent = New Decimal(New Integer() {3339, 0, 0, 131072})
         Me.SPMeasureData.Resizable = True
         Me.SPMeasureData.ShowSplitter = False
         Me.SPMeasureData.Size = New System.Drawing.Size(195, 271)
@@ -349,21 +349,21 @@ Partial Class DialogDesignRankAnalysis
         '
         Me.SPFilterData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPFilterData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPFilterData.ContentMarginBottom = 0
-        Me.SPFilterData.ContentMarginLeft = 0
-        Me.SPFilterData.ContentMarginRight = 0
-        Me.SPFilterData.ContentMarginTop = 0
+        Me.SPFilterData.ControlBottomOffset = 0
+        Me.SPFilterData.ControlLeftOffset = 0
+        Me.SPFilterData.ControlRightOffset = 0
+        Me.SPFilterData.ControlTopOffset = 0
         Me.SPFilterData.CPHeaders.Add(Me.HeaderFilterData)
         Me.SPFilterData.DrawBorder = False
-        Me.SPFilterData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPFilterData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPFilterData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPFilterData.HeaderVisible = True
+        Me.SPFilterData.ShowHeaders = True
         Me.SPFilterData.Index = 0
         Me.SPFilterData.Location = New System.Drawing.Point(398, 0)
         Me.SPFilterData.Name = "SPFilterData"
         Me.SPFilterData.NoDataText = ""
         Me.SPFilterData.PanelId = "_47FC2BA-A0F0-4116-BE7E-4A32634B30A"
-        Me.SPFilterData.Percentage = New Decimal(New Integer() {3322, 0, 0, 131072})
+        Me.SPFilterData.PanelPercent = New Decimal(New Integer() {3322, 0, 0, 131072})
         Me.SPFilterData.Resizable = True
         Me.SPFilterData.ShowSplitter = False
         Me.SPFilterData.Size = New System.Drawing.Size(194, 271)
@@ -418,21 +418,21 @@ Partial Class DialogDesignRankAnalysis
         '
         Me.SPStartMemberData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPStartMemberData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPStartMemberData.ContentMarginBottom = 0
-        Me.SPStartMemberData.ContentMarginLeft = 0
-        Me.SPStartMemberData.ContentMarginRight = 0
-        Me.SPStartMemberData.ContentMarginTop = 0
+        Me.SPStartMemberData.ControlBottomOffset = 0
+        Me.SPStartMemberData.ControlLeftOffset = 0
+        Me.SPStartMemberData.ControlRightOffset = 0
+        Me.SPStartMemberData.ControlTopOffset = 0
         Me.SPStartMemberData.CPHeaders.Add(Me.HeaderStartTime)
         Me.SPStartMemberData.DrawBorder = False
-        Me.SPStartMemberData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPStartMemberData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPStartMemberData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPStartMemberData.HeaderVisible = True
+        Me.SPStartMemberData.ShowHeaders = True
         Me.SPStartMemberData.Index = 0
         Me.SPStartMemberData.Location = New System.Drawing.Point(0, 0)
         Me.SPStartMemberData.Name = "SPStartMemberData"
         Me.SPStartMemberData.NoDataText = ""
         Me.SPStartMemberData.PanelId = "_B4BCC03-AD90-458D-8251-7B02985C30E"
-        Me.SPStartMemberData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPStartMemberData.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
         Me.SPStartMemberData.Resizable = True
         Me.SPStartMemberData.ShowSplitter = False
         Me.SPStartMemberData.Size = New System.Drawing.Size(294, 271)
@@ -462,21 +462,21 @@ Partial Class DialogDesignRankAnalysis
         '
         Me.SPEndMemberData.BackColor = System.Drawing.Color.FromArgb(218, 223, 228)
         Me.SPEndMemberData.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010Blue
-        Me.SPEndMemberData.ContentMarginBottom = 0
-        Me.SPEndMemberData.ContentMarginLeft = 0
-        Me.SPEndMemberData.ContentMarginRight = 0
-        Me.SPEndMemberData.ContentMarginTop = 0
+        Me.SPEndMemberData.ControlBottomOffset = 0
+        Me.SPEndMemberData.ControlLeftOffset = 0
+        Me.SPEndMemberData.ControlRightOffset = 0
+        Me.SPEndMemberData.ControlTopOffset = 0
         Me.SPEndMemberData.CPHeaders.Add(Me.HeaderEndTime)
         Me.SPEndMemberData.DrawBorder = False
-        Me.SPEndMemberData.FocusColor = System.Drawing.Color.FromArgb(127, 127, 127)
+        Me.SPEndMemberData.FocusBorderColor = System.Drawing.Color.FromArgb(127, 127, 127)
         Me.SPEndMemberData.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPEndMemberData.HeaderVisible = True
+        Me.SPEndMemberData.ShowHeaders = True
         Me.SPEndMemberData.Index = 0
         Me.SPEndMemberData.Location = New System.Drawing.Point(298, 0)
         Me.SPEndMemberData.Name = "SPEndMemberData"
         Me.SPEndMemberData.NoDataText = ""
         Me.SPEndMemberData.PanelId = "_AE612A8-B907-4618-9365-37B690EFDCE"
-        Me.SPEndMemberData.Percentage = New Decimal(New Integer() {500, 0, 0, 65536})
+        Me.SPEndMemberData.PanelPercent = New Decimal(New Integer() {500, 0, 0, 65536})
         Me.SPEndMemberData.Resizable = True
         Me.SPEndMemberData.ShowSplitter = False
         Me.SPEndMemberData.Size = New System.Drawing.Size(294, 271)

@@ -84,7 +84,7 @@ Partial Public Class DialogLinkedParameters
 
 							For Each mvarPanel In mvarPanelNode.SmartPanels
 
-								mvarPanelRootNode = New TreeNode(mvarPanel.myID.ToString(), 9, 9)
+								mvarPanelRootNode = New TreeNode(mvarPanel.ID.ToString(), 9, 9)
 
 								If mvarPanel.Controls.Count > 0 Then
 

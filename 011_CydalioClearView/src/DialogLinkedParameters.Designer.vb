@@ -122,24 +122,24 @@ Partial Class DialogLinkedParameters
         '
         'SPAvailable
         '
-        Me.SPAvailable.BorderColor = System.Drawing.Color.FromArgb(CType(CType(193, Byte), Integer), CType(CType(219, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.SPAvailable.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(193, Byte), Integer), CType(CType(219, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.SPAvailable.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Blue
-        Me.SPAvailable.ContentMarginBottom = 0
-        Me.SPAvailable.ContentMarginLeft = 0
-        Me.SPAvailable.ContentMarginRight = 0
-        Me.SPAvailable.ContentMarginTop = 0
+        Me.SPAvailable.ControlBottomOffset = 0
+        Me.SPAvailable.ControlLeftOffset = 0
+        Me.SPAvailable.ControlRightOffset = 0
+        Me.SPAvailable.ControlTopOffset = 0
         Me.SPAvailable.CPHeaders.Add(Me.SuperHeader1)
         Me.SPAvailable.Dock = System.Windows.Forms.DockStyle.Left
-        Me.SPAvailable.DropShadow = False
+        Me.SPAvailable.ShowShadow = False
         Me.SPAvailable.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPAvailable.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPAvailable.Gradient = False
+        Me.SPAvailable.DrawGradient = False
         Me.SPAvailable.GradientAngle = 0
         Me.SPAvailable.Location = New System.Drawing.Point(0, 24)
         Me.SPAvailable.Name = "SPAvailable"
-        Me.SPAvailable.PanelKey = "_6F771E5-7310-44C8-89FD-9ED418BAB60"
-        Me.SPAvailable.Ratio = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SPAvailable.ShowBorder = True
+        Me.SPAvailable.PanelID = "_6F771E5-7310-44C8-89FD-9ED418BAB60"
+        Me.SPAvailable.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPAvailable.DrawBorder = True
         Me.SPAvailable.Size = New System.Drawing.Size(200, 273)
         Me.SPAvailable.Style = Nothing
         Me.SPAvailable.TabIndex = 32
@@ -174,24 +174,24 @@ Partial Class DialogLinkedParameters
         '
         'SPDependent
         '
-        Me.SPDependent.BorderColor = System.Drawing.Color.FromArgb(CType(CType(193, Byte), Integer), CType(CType(219, Byte), Integer), CType(CType(255, Byte), Integer))
+        Me.SPDependent.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(193, Byte), Integer), CType(CType(219, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.SPDependent.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Blue
-        Me.SPDependent.ContentMarginBottom = 0
-        Me.SPDependent.ContentMarginLeft = 0
-        Me.SPDependent.ContentMarginRight = 0
-        Me.SPDependent.ContentMarginTop = 0
+        Me.SPDependent.ControlBottomOffset = 0
+        Me.SPDependent.ControlLeftOffset = 0
+        Me.SPDependent.ControlRightOffset = 0
+        Me.SPDependent.ControlTopOffset = 0
         Me.SPDependent.CPHeaders.Add(Me.SuperHeader2)
         Me.SPDependent.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.SPDependent.DropShadow = False
+        Me.SPDependent.ShowShadow = False
         Me.SPDependent.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPDependent.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPDependent.Gradient = False
+        Me.SPDependent.DrawGradient = False
         Me.SPDependent.GradientAngle = 0
         Me.SPDependent.Location = New System.Drawing.Point(204, 24)
         Me.SPDependent.Name = "SPDependent"
-        Me.SPDependent.PanelKey = "_295BA7A-401B-40BE-B3D1-4BB5DD144AE"
-        Me.SPDependent.Ratio = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SPDependent.ShowBorder = True
+        Me.SPDependent.PanelID = "_295BA7A-401B-40BE-B3D1-4BB5DD144AE"
+        Me.SPDependent.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPDependent.DrawBorder = True
         Me.SPDependent.Size = New System.Drawing.Size(248, 273)
         Me.SPDependent.Style = Nothing
         Me.SPDependent.TabIndex = 34

@@ -181,9 +181,9 @@ Partial Public Class PowerMDXDesigner
         End If
 
         ' A panel with no header controls does nothing.
-        If ThisPanel.SmartHeaderControl.Count > 0 _
+        If ThisPanel.CPHeaders.Count > 0 _
         Then
-            ThisHeader = DirectCast(ThisPanel.SmartHeaderControl(0), CPHeader)
+            ThisHeader = DirectCast(ThisPanel.CPHeaders(0), CPHeader)
 
             If ThisHeader.Tag Is Nothing _
             Then

@@ -739,25 +739,25 @@ Partial Public Class PowerMDXEditor
         '
         'SPTable
         '
-        Me.SPTable.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
+        Me.SPTable.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPTable.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
-        Me.SPTable.MarginBottom = 0
-        Me.SPTable.MarginLeft = 0
-        Me.SPTable.MarginRight = 0
+        Me.SPTable.ControlBottomOffset = 0
+        Me.SPTable.ControlLeftOffset = 0
+        Me.SPTable.ControlRightOffset = 0
         Me.SPTable.CornerRadius = 0
-        Me.SPTable.Headers.Add(Me.CPHeader1)
+        Me.SPTable.CPHeaders.Add(Me.CPHeader1)
         Me.SPTable.DrawBorder = False
-        Me.SPTable.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPTable.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPTable.HeaderFont = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPTable.HeaderVisible = True
+        Me.SPTable.ShowHeaders = True
         Me.SPTable.Index = 0
         Me.SPTable.Location = New System.Drawing.Point(0, 0)
         Me.SPTable.Name = "SPTable"
-        Me.SPTable.PanelText = ""
+        Me.SPTable.PanelCaption = ""
         Me.SPTable.PanelID = "_93301B3-DFA7-4946-B801-73495F36DF8"
-        Me.SPTable.Percentage = New Decimal(New Integer() {100, 0, 0, 0})
+        Me.SPTable.PanelPercent = New Decimal(New Integer() {100, 0, 0, 0})
         Me.SPTable.Resizable = True
-        Me.SPTable.Selected = False
+        Me.SPTable.IsActive = False
         Me.SPTable.Size = New System.Drawing.Size(592, 196)
         Me.SPTable.SmartPanelViewer = Me.SPVData
         Me.SPTable.TabIndex = 0
@@ -806,27 +806,27 @@ Partial Public Class PowerMDXEditor
         '
         'SPMdx
         '
-        Me.SPMdx.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
+        Me.SPMdx.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPMdx.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
-        Me.SPMdx.MarginBottom = 0
-        Me.SPMdx.MarginLeft = 0
-        Me.SPMdx.MarginRight = 0
+        Me.SPMdx.ControlBottomOffset = 0
+        Me.SPMdx.ControlLeftOffset = 0
+        Me.SPMdx.ControlRightOffset = 0
         Me.SPMdx.Controls.Add(Me.MdxEditor)
         Me.SPMdx.CornerRadius = 0
-        Me.SPMdx.Headers.Add(Me.CPHeader2)
+        Me.SPMdx.CPHeaders.Add(Me.CPHeader2)
         Me.SPMdx.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPMdx.DrawBorder = False
-        Me.SPMdx.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPMdx.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPMdx.HeaderFont = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPMdx.HeaderVisible = True
+        Me.SPMdx.ShowHeaders = True
         Me.SPMdx.Index = 0
         Me.SPMdx.Location = New System.Drawing.Point(0, 0)
         Me.SPMdx.Name = "SPMdx"
-        Me.SPMdx.PanelText = ""
+        Me.SPMdx.PanelCaption = ""
         Me.SPMdx.PanelID = "_DD929FF-5DF7-4898-B92E-332686661A4"
-        Me.SPMdx.Percentage = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPMdx.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPMdx.Resizable = True
-        Me.SPMdx.Selected = False
+        Me.SPMdx.IsActive = False
         Me.SPMdx.Size = New System.Drawing.Size(590, 317)
         Me.SPMdx.SmartPanelViewer = Nothing
         Me.SPMdx.TabIndex = 1

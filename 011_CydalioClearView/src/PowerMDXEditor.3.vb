@@ -134,8 +134,8 @@ Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
 
     Public Overridable ReadOnly Property Cube() As Cube
         Get
-            ' DirectCast throws if Source is not a Cube; a Nothing source comes back as Nothing.
-            Return DirectCast(Me.PivotTable.Source, Cydalio.Connectors.Olap.Cube)
+            ' DirectCast throws if Cube is not a Cube; a Nothing cube comes back as Nothing.
+            Return DirectCast(Me.PivotTable.Cube, Cydalio.Connectors.Olap.Cube)
         End Get
     End Property
 

@@ -140,15 +140,15 @@ Partial Public Class PowerMDXEditor
 
         Dim SP As SmartPanel = DirectCast(MySender, SmartPanel)
         '-- Cancel query running.
-        If SP.SmartPanelHeader.Count <= 0 Then Exit Sub
+        If SP.Controls.Count <= 0 Then Exit Sub
 
         ' The interface is looked up by its full name, so only headers implementing IQuery can be
         ' cancelled; anything else is skipped silently.
-        Dim aType As Type = SP.SmartPanelHeader(0).GetType().GetInterface(GetType(IQuery).ToString())
+        Dim aType As Type = SP.Controls(0).GetType().GetInterface(GetType(IQuery).ToString())
 
         If aType IsNot Nothing AndAlso aType.IsInterface Then
 
-            Dim Query As IQuery = CType(SP.SmartPanelHeader(0), IQuery)
+            Dim Query As IQuery = CType(SP.Controls(0), IQuery)
             Query.Cancel()
 
 
@@ -162,9 +162,9 @@ Partial Public Class PowerMDXEditor
 
         Dim SP As SmartPanel = DirectCast(MySender, SmartPanel)
 
-        If SP.Headers.Count <= 0 Then Exit Sub
+        If SP.CPHeaders.Count <= 0 Then Exit Sub
 
-        Dim Header As CPHeader = CType(SP.Headers(0), CPHeader)
+        Dim Header As CPHeader = CType(SP.CPHeaders(0), CPHeader)
 
         If Header.Tag Is Nothing Then Exit Sub
         ' The Tag type must match ApplicationError exactly; other tags show nothing.

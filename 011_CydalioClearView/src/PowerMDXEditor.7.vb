@@ -33,7 +33,7 @@ Partial Public Class PowerMDXEditor
         ' second Select below drives the status bar text, and for terminal states both blocks
         ' update the progress.
         Select Case MyProperty
-            Case PivotTableEvents.ViewStateExecuting
+            Case PivotTableEvents.ExecutingQuery
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
                     ' Only the first item of the panel carries the executing flag.
@@ -43,14 +43,14 @@ Partial Public Class PowerMDXEditor
                 End If
             ' For ExecuteCancelled, the second Select runs after this one and sets "Cancelling
             ' query..." as busy, so that message overrides the reset done here.
-            Case PivotTableEvents.ViewStateCompleted, PivotTableEvents.ViewStateError, PivotTableEvents.ViewStateFailed, PivotTableEvents.ViewStateExecuteCancelled
+            Case PivotTableEvents.ExecutionCompleted, PivotTableEvents.ExecutionError, PivotTableEvents.ViewStateFailed, PivotTableEvents.ExecutionCancelled
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
                     If myPanel.Items.Count > 0 And myPanel.Items(0).IsExecuting Then
                         myPanel.Items(0).IsExecuting = False
                     End If
                 End If
-                If MyProperty = PivotTableEvents.ViewStateError Then
+                If MyProperty = PivotTableEvents.ExecutionError Then
                     ' The exact type test skips subclasses of ApplicationError, so only an
                     ' exact ApplicationError is stored on the panel. TryCast in the second
                     ' Select still shows derived errors to the user.
@@ -68,17 +68,17 @@ Partial Public Class PowerMDXEditor
         End Select
 
         Select Case MyProperty
-            Case PivotTableEvents.ViewStateParsing
+            Case PivotTableEvents.AnalysingQuery
                 SetPanelProgress("Analyzing query...", True)
-            Case PivotTableEvents.ViewStateExecuting
+            Case PivotTableEvents.ExecutingQuery
                 SetPanelProgress("Executing query...", True)
-            Case PivotTableEvents.ViewStateExecuted
+            Case PivotTableEvents.DisplayingCellset
                 SetPanelProgress("Displaying...", True)
-            Case PivotTableEvents.ViewStateDisplayed
+            Case PivotTableEvents.DisplayedCellset
                 SetPanelProgress(ProcessingLabel, False)
-            Case PivotTableEvents.ViewStateCompleted
+            Case PivotTableEvents.ExecutionCompleted
                 SetPanelProgress(ProcessingLabel, False)
-            Case PivotTableEvents.ViewStateError
+            Case PivotTableEvents.ExecutionError
                 If MyData IsNot Nothing Then
                     Dim myError As ApplicationError = TryCast(MyData, ApplicationError)
                     If myError IsNot Nothing AndAlso Not String.IsNullOrEmpty(myError.Message) Then
@@ -90,15 +90,15 @@ Partial Public Class PowerMDXEditor
                 SetPanelProgress(ProcessingLabel, False)
             Case PivotTableEvents.ViewStateFailed
                 SetPanelProgress(ProcessingLabel, False)
-            Case PivotTableEvents.ViewStateExecuteCancelled
+            Case PivotTableEvents.ExecutionCancelled
                 SetPanelProgress("Cancelling query...", True)
-            Case PivotTableEvents.Verifying
+            Case PivotTableEvents.Segmentation_BatchRunning
                 SetPanelProgress("Running Segmentation Analysis...", True)
-            Case PivotTableEvents.Verified
+            Case PivotTableEvents.Segmentation_Running
                 SetPanelProgress("Running Segmentation Analysis...", True)
-            Case PivotTableEvents.VerifyReset
+            Case PivotTableEvents.Segmentation_Removing
                 SetPanelProgress("Removing Segmentation Analysis...", True)
-            Case PivotTableEvents.Calculate
+            Case PivotTableEvents.EndCalculation
                 SetPanelProgress(ProcessingLabel, False)
             Case PivotTableEvents.NestedMeasureSeparating
                 SetPanelProgress(ProcessingLabel, False)
@@ -106,7 +106,7 @@ Partial Public Class PowerMDXEditor
                 SetPanelProgress(ProcessingLabel, False)
             Case PivotTableEvents.FontChanged
                 SetPanelProgress(ProcessingLabel, False)
-            Case PivotTableEvents.DistributionAnalysis
+            Case PivotTableEvents.Distribution_Running
                 SetPanelProgress("Running Distribution Analysis...", True)
             Case PivotTableEvents.ViewStateDisposed
                 SetPanelProgress(ProcessingLabel, False)

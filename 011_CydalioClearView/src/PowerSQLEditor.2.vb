@@ -563,23 +563,23 @@ Partial Public Class PowerSQLEditor
         '
         Me.SPResults.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPResults.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010
-        Me.SPResults.ContentMarginBottom = 0
-        Me.SPResults.ContentMarginLeft = 0
-        Me.SPResults.ContentMarginRight = 0
+        Me.SPResults.ControlBottomOffset = 0
+        Me.SPResults.ControlLeftOffset = 0
+        Me.SPResults.ControlRightOffset = 0
         Me.SPResults.CornerRadius = 0
         Me.SPResults.CPHeaders.Add(Me.CPHeaderResults)
         Me.SPResults.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPResults.DrawGradient = False
         Me.SPResults.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPResults.Font = New System.Drawing.Font("Segoe UI", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.World)
-        Me.SPResults.HeaderVisible = True
+        Me.SPResults.ShowHeaders = True
         Me.SPResults.Indent = 0
         Me.SPResults.Location = New System.Drawing.Point(0, 0)
         Me.SPResults.Name = "SPResults"
         Me.SPResults.Description = ""
-        Me.SPResults.PanelGuid = "_2BF02FA-AAA1-4469-AA63-CB8057AE6B3"
-        Me.SPResults.PanelValue = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SPResults.ShowBorder = True
+        Me.SPResults.PanelID = "_2BF02FA-AAA1-4469-AA63-CB8057AE6B3"
+        Me.SPResults.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPResults.DrawBorder = True
         Me.SPResults.ShowShadow = False
         Me.SPResults.Size = New System.Drawing.Size(592, 196)
         Me.SPResults.Source = Nothing
@@ -608,9 +608,9 @@ Partial Public Class PowerSQLEditor
         '
         Me.SPEditor.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.SPEditor.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Office2010
-        Me.SPEditor.ContentMarginBottom = 0
-        Me.SPEditor.ContentMarginLeft = 0
-        Me.SPEditor.ContentMarginRight = 0
+        Me.SPEditor.ControlBottomOffset = 0
+        Me.SPEditor.ControlLeftOffset = 0
+        Me.SPEditor.ControlRightOffset = 0
         Me.SPEditor.Controls.Add(Me.MdxEditor)
         Me.SPEditor.CornerRadius = 0
         Me.SPEditor.CPHeaders.Add(Me.CPHeaderEditor)
@@ -618,14 +618,14 @@ Partial Public Class PowerSQLEditor
         Me.SPEditor.DrawGradient = False
         Me.SPEditor.EdgeColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPEditor.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPEditor.HeaderVisible = True
+        Me.SPEditor.ShowHeaders = True
         Me.SPEditor.Indent = 0
         Me.SPEditor.Location = New System.Drawing.Point(200, 152)
         Me.SPEditor.Name = "SPEditor"
         Me.SPEditor.Description = ""
-        Me.SPEditor.PanelGuid = "_B3E7DA9-CF68-4BBF-9137-F41DF43A23F"
-        Me.SPEditor.PanelValue = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SPEditor.ShowBorder = True
+        Me.SPEditor.PanelID = "_B3E7DA9-CF68-4BBF-9137-F41DF43A23F"
+        Me.SPEditor.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.SPEditor.DrawBorder = True
         Me.SPEditor.ShowShadow = False
         Me.SPEditor.Size = New System.Drawing.Size(592, 319)
         Me.SPEditor.Source = Nothing

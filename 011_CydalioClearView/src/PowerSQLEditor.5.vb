@@ -130,7 +130,7 @@ Partial Public Class PowerSQLEditor
         If String.IsNullOrEmpty(myPanelText) Then Return
 
         Select Case MyProperty
-            Case SQLTableEvents.IssueError
+            Case SQLTableEvents.ExecutionError
                 myIsValid = (MyData IsNot Nothing)
                 If (myIsValid) Then
                     myApplicationError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
@@ -147,15 +147,15 @@ Partial Public Class PowerSQLEditor
                 SetPanelProgress(String.Empty, False)
             ' Preparing leaves the current progress text as it is.
             Case SQLTableEvents.Preparing
-            Case SQLTableEvents.Executing
+            Case SQLTableEvents.ExecutingQuery
                 SetPanelProgress("Executing query...", True)
-            Case SQLTableEvents.Analysing
+            Case SQLTableEvents.AnalysingQuery
                 SetPanelProgress("Analyzing query...", True)
-            Case SQLTableEvents.Displaying
+            Case SQLTableEvents.DisplayingCellset
                 SetPanelProgress("Displaying...", True)
-            Case SQLTableEvents.Cancel
+            Case SQLTableEvents.ExecutionCancelling
                 SetPanelProgress("Cancelling query...", True)
-            Case SQLTableEvents.Finished
+            Case SQLTableEvents.ExecutionCompleted
                 SetPanelProgress(String.Empty, False)
         End Select
     End Sub

@@ -95,7 +95,7 @@ Partial Public Class PowerSegmentation
         ' for them.
         Select Case MyProperty
 
-            Case SegmentationEvents.SAExecute
+            Case SegmentationEvents.ExecutingQuery
                 Me.SetPanelProgress("Executing query...")
 
                 ' The first item is selected only when the sender sits directly in a SmartPanel. A
@@ -109,7 +109,7 @@ Partial Public Class PowerSegmentation
                     End If
                 End If
 
-            Case SegmentationEvents.ExecutionCompleted, SegmentationEvents.SACancel,
+            Case SegmentationEvents.ExecutionCompleted, SegmentationEvents.ExecutionCancelling,
                  SegmentationEvents.SAUpdateDataCompleted, SegmentationEvents.SAClear
 
                 DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
@@ -126,10 +126,10 @@ Partial Public Class PowerSegmentation
 
         Select Case MyProperty
 
-            Case SegmentationEvents.SAPrepareData
+            Case SegmentationEvents.PreparingData
                 Me.SetPanelProgress("Preparing data...")
 
-            Case SegmentationEvents.SARunCompleted
+            Case SegmentationEvents.Segmentation_Completed
                 Me.SetPanelProgress(String.Empty, False)
 
                 ' Results are kept only once the sender holds at least two snapshots. The current
@@ -143,16 +143,16 @@ Partial Public Class PowerSegmentation
                     Me.mvarSAData = MySAData
                 End If
 
-            Case SegmentationEvents.SADisplayData
+            Case SegmentationEvents.Displaying
                 Me.SetPanelProgress("Displaying data...")
 
-            Case SegmentationEvents.SACancel
+            Case SegmentationEvents.ExecutionCancelling
                 Me.SetPanelProgress("Cancelling query...")
 
-            Case SegmentationEvents.SARun
+            Case SegmentationEvents.Segmentation_Running
                 Me.SetPanelProgress("Running Segmentation Analysis...")
 
-            Case SegmentationEvents.SARemove
+            Case SegmentationEvents.Segmentation_Removing
                 Me.SetPanelProgress("Removing Segmentation Analysis...")
 
             Case SegmentationEvents.ExecutionCompleted

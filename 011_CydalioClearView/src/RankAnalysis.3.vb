@@ -104,7 +104,7 @@ Partial Public Class RankAnalysis
     ''' change clears KeepPosition, and every other handled change sets it.
     ''' </summary>
     Public Sub OnPivotTableEvents(ByRef MySender As PivotTable, ByVal MyProperty As PivotTableEvents, ByRef MyData As Object) Implements IPivotTableEvents.OnPivotTableEvents
-        Select Case MySender.UsageMode
+        Select Case MySender.QueryUsageMode
             Case Cydalio.Solutions.QueryUsageMode.Crosstab
                 Select Case MyProperty
                     Case PivotTableEvents.RowChanged
@@ -189,14 +189,14 @@ Partial Public Class RankAnalysis
         Me.RankBehaviourSourceGrid.InitialiseRankData(MyMember, CType(Me.RSData, Cydalio.BIAnalysis.RankStability.RSData).Measure)
         Me.TrendDataSourceGrid.InitialiseTrendData(MyMember, CType(Me.RSData, Cydalio.BIAnalysis.RankStability.RSData).Measure)
         Me.TrendRankSourceGrid.InitialiseTrendRank(MyMember, CType(Me.RSData, Cydalio.BIAnalysis.RankStability.RSData).Measure)
-        Me.RankDistributionSourceGrid.InitialiseRankDistibutionr(MyMember, CType(Me.RSData, Cydalio.BIAnalysis.RankStability.RSData).Measure)
+        Me.RankDistributionSourceGrid.InitialiseRankDistibution(MyMember, CType(Me.RSData, Cydalio.BIAnalysis.RankStability.RSData).Measure)
 
         ' The colour schema is applied only to the four grids; the graphs are not passed it
         ' here.
-        Me.RankBehaviourSourceGrid.ApplyColorSchema(Me.ColorSchema)
-        Me.TrendDataSourceGrid.ApplyColorSchema(Me.ColorSchema)
-        Me.TrendRankSourceGrid.ApplyColorSchema(Me.ColorSchema)
-        Me.RankDistributionSourceGrid.ApplyColorSchema(Me.ColorSchema)
+        Me.RankBehaviourSourceGrid.ColorSchema = Me.ColorSchema
+        Me.TrendDataSourceGrid.ColorSchema = Me.ColorSchema
+        Me.TrendRankSourceGrid.ColorSchema = Me.ColorSchema
+        Me.RankDistributionSourceGrid.ColorSchema = Me.ColorSchema
 
     End Sub
 
