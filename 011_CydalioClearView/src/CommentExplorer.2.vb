@@ -35,7 +35,7 @@ Partial Public Class CommentExplorer
         ' A null Comments value or any load failure is swallowed, leaving the box empty.
         Try
             Dim D As IBaseDocument
-            D = Me.Caller.DesignDocument
+            D = Me.Caller.CurrentDocument
             MyLoad = D Is Nothing
             If Not MyLoad Then
                 ' Comments starting with "{\rtf" are loaded as formatted RTF; anything else is
@@ -106,7 +106,7 @@ Partial Public Class CommentExplorer
 
             If MyExists Then
                 MyLoadPath = ""
-                MyLoadPath = Me.Caller.Solution.TempPath & "\" & PFiles.UniqueFolderName(False, True)
+                MyLoadPath = Me.Caller.Solution.SolutionClient.CommentsDirectory & "\" & PFiles.UniqueFolderName(False, True)
 
                 ' The path is stored before OpenFile("") runs, because OpenFile reads CommentFile
                 ' again and would otherwise re-enter this block.
@@ -309,7 +309,7 @@ Partial Public Class CommentExplorer
         Try
 
             Dim MyWorkbook As IBaseDocument
-            MyWorkbook = Me.Caller.DesignDocument
+            MyWorkbook = Me.Caller.CurrentDocument
 
             MyCheck = MyWorkbook Is Nothing
 

@@ -212,7 +212,7 @@ Partial Public Class CommentExplorer
         End Try
     End Sub 'OnRTBCommentsMouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
-    Private Sub MenuBackColor_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuBackColor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuBackColor.Click
         Try
             ' The dialog opens on the current background colour, and the selection keeps its
             ' colour unless OK is chosen.
@@ -241,7 +241,7 @@ Partial Public Class CommentExplorer
         End Try
     End Sub 'MenuCut_Click(sender As Object, e As System.EventArgs)
 
-    Private Sub MenuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuPaste.Click
         Try
             Me.RTBComments.Paste()
         Catch ex As Exception
@@ -262,7 +262,7 @@ Partial Public Class CommentExplorer
         Me.RTBComments.Undo()
     End Sub 'MenuUndo_Click(sender As Object, e As System.EventArgs)
 
-    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuSelectAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSelectAll.Click
         Try
             Me.RTBComments.SelectAll()
         Catch ex As Exception

@@ -44,7 +44,6 @@ Partial Public Class CommentExplorer
         ' Any exception, such as a resource that cannot be found or read, is reported and ends the
         ' setup there. Menu items added before the failure stay in place.
         Try
-            Me.cmbFonts.ComboStyle = Cydalio.Win.Controls.ComboStyleEnum.Fonts
             Dim MyAssembly As Assembly
 
             MyAssembly = Assembly.GetExecutingAssembly
@@ -55,7 +54,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Bold.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnBold, MyIcon)
+            PrepareToolButton(Me.TSButtonBold, MyIcon)
             MyS.Close()
 
             ' The same icon is shared by the toolbar button and its matching context menu entry.
@@ -69,7 +68,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Italic.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnItalic, MyIcon)
+            PrepareToolButton(Me.TSButtonItalic, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuItalicString))
             CType(Me.PopupMenu.Items(2), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.I), Keys)
@@ -79,7 +78,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Underline.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnUnderline, MyIcon)
+            PrepareToolButton(Me.TSButtonUnderline, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuUnderlineString))
             CType(Me.PopupMenu.Items(4), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.U), Keys)
@@ -90,7 +89,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Font.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnFonts, MyIcon)
+            PrepareToolButton(Me.TSButtonFont, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.FontString & "..."))
             PrepareMenuItem(CType(Me.PopupMenu.Items(6), ToolStripMenuItem), MyIcon)
@@ -100,7 +99,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Left.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnLeft, MyIcon)
+            PrepareToolButton(Me.TSButtonLeft, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuLeftString))
             CType(Me.PopupMenu.Items(8), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.L), Keys)
@@ -110,7 +109,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Centre.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnCenter, MyIcon)
+            PrepareToolButton(Me.TSButtonMiddle, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuCentreString))
             CType(Me.PopupMenu.Items(9), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.E), Keys)
@@ -120,7 +119,7 @@ Partial Public Class CommentExplorer
 
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Right.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnRight, MyIcon)
+            PrepareToolButton(Me.TSButtonRight, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuRightString))
             CType(Me.PopupMenu.Items(10), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.R), Keys)
@@ -133,7 +132,6 @@ Partial Public Class CommentExplorer
             Me.MenuBackColor = New System.Windows.Forms.ToolStripMenuItem(My.Resources.MenuBackColorString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.BackColor.ico")
             MyIcon = New Icon(MyS)
-            Me.btnBackColor.Image = MyIcon.ToBitmap()
             MyIcon.Dispose()
             MyS.Close()
             PrepareMenuItem(Me.MenuBackColor, MyIcon)
@@ -142,7 +140,6 @@ Partial Public Class CommentExplorer
             Me.MenuPaste = New ToolStripMenuItem(My.Resources.MenuPasteString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Paste.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnPaste, MyIcon)
             MyS.Close()
 
             Me.PopupMenu.Items.Add(Me.MenuPaste)
@@ -150,7 +147,6 @@ Partial Public Class CommentExplorer
             Me.MenuSelectAll = New ToolStripMenuItem(My.Resources.MenuSelectAllString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.Select.ico")
             MyIcon = New Icon(MyS)
-            PrepareToolButton(Me.btnSelectAll, MyIcon)
             MyS.Close()
 
             Me.PopupMenu.Items.Add(Me.MenuSelectAll)
