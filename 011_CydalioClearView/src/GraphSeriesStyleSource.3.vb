@@ -42,7 +42,7 @@ Partial Public Class GraphSeriesStyleSource
 
         Try
             ' Select chart series type
-            With cboSeriesType
+            With CboDisplay
                 ' Each list is filled only once; later calls keep the existing items and the
                 ' user's current choice.
                 If .Items.Count = 0 Then
@@ -59,7 +59,7 @@ Partial Public Class GraphSeriesStyleSource
                 End If
             End With
 
-            With cboFillType
+            With CboFillStyle
                 If .Items.Count = 0 Then
                     Dim objSeriesDisplayType As C1.Win.C1Chart.FillTypeEnum
 
@@ -92,7 +92,7 @@ Partial Public Class GraphSeriesStyleSource
                 End If
             End With
 
-            With cboLineType
+            With CboPattern
                 If .Items.Count = 0 Then
                     Dim objSeriesDisplayType As C1.Win.C1Chart.LinePatternEnum
 
@@ -103,7 +103,7 @@ Partial Public Class GraphSeriesStyleSource
                 End If
             End With
 
-            With cboSymbol
+            With CboShape
                 If .Items.Count = 0 Then
                     Dim objSeriesDisplayType As C1.Win.C1Chart.SymbolShapeEnum
 
@@ -118,15 +118,15 @@ Partial Public Class GraphSeriesStyleSource
 
         If PivotGraph2D IsNot Nothing Then
             Try
-                If mvarPivotGraph2D.Graph IsNot Nothing Then
-                    If mvarPivotGraph2D.Graph.Data IsNot Nothing Then
-                        If mvarPivotGraph2D.Graph.Data.Series IsNot Nothing Then
+                If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
+                    If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
+                        If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
                             MyPivotSeries = Nothing
 
                             If PivotGraph2D.IsAxisY2Selected Then
-                                MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y2Series
+                                MyPivotSeries = mvarPivotGraph2D.PivotGraphSetting.PivotGraphChart.ChartDataSeries1
                             Else
-                                MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y1Series
+                                MyPivotSeries = mvarPivotGraph2D.PivotGraphSetting.PivotGraphChart.ChartDataSeries0
                             End If
 
                             If MyPivotSeries IsNot Nothing Then
@@ -134,7 +134,7 @@ Partial Public Class GraphSeriesStyleSource
                                 ' combo must list the same series in the same order as this pivot
                                 ' series list. If the list was empty the index is -1 and the Try
                                 ' leaves Series as Nothing.
-                                mvarSeries = CType(MyPivotSeries.Item(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
+                                mvarSeries = CType(MyPivotSeries.Series(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
                                 LoadSeriesStyle()
                             End If
                         End If
@@ -161,7 +161,7 @@ Partial Public Class GraphSeriesStyleSource
         End Get
     End Property
 
-    Private Sub CboSelectedSeries_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub CboSelectedSeries_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs) Handles CboSelectedSeries.SelectedIndexChanged
         Dim MyPivotSeries As PivotGraphChartDataSeries
 
         ' Skips selection changes raised while InitialiseStyles is still filling and selecting the
@@ -183,19 +183,19 @@ Partial Public Class GraphSeriesStyleSource
         mvarSeries = Nothing
 
         Try
-            If mvarPivotGraph2D.Graph IsNot Nothing Then
-                If mvarPivotGraph2D.Graph.Data IsNot Nothing Then
-                    If mvarPivotGraph2D.Graph.Data.Series IsNot Nothing Then
+            If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
+                If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
+                    If mvarPivotGraph2D.PivotGraphSetting IsNot Nothing Then
                         MyPivotSeries = Nothing
 
                         If PivotGraph2D.IsAxisY2Selected Then
-                            MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y2Series
+                            MyPivotSeries = mvarPivotGraph2D.PivotGraphSetting.PivotGraphChart.ChartDataSeries1
                         Else
-                            MyPivotSeries = mvarPivotGraph2D.Graph.Data.Y1Series
+                            MyPivotSeries = mvarPivotGraph2D.PivotGraphSetting.PivotGraphChart.ChartDataSeries0
                         End If
 
                         If MyPivotSeries IsNot Nothing Then
-                            mvarSeries = CType(MyPivotSeries.Item(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
+                            mvarSeries = CType(MyPivotSeries.Series(cboSelectedSeries.SelectedIndex), PivotGraphSeries)
                             LoadSeriesStyle()
                         End If
                     End If

@@ -1,3 +1,4 @@
+' Left out (README): the display handlers of another series-style design (SelectedGraph, SeriesStyle.DisplayType, DialogSelectPivotGraphSeries.LoadSeries/SeriesList) that nothing wires.
 Imports Cydalio.Common
 Imports Cydalio.Common.Graph
 Imports Cydalio.Win.Controls
