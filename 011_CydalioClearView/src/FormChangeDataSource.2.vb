@@ -81,7 +81,7 @@ Partial Public Class FormChangeDataSource
 
         ' CType throws if the data source's parent is not a Solution, and gives Nothing when the
         ' data source has no parent.
-        mvarSolution = CType(MyDataSource.Parent, Solution)
+        mvarSolution = CType(MyDataSource.Solution, Solution)
 
         Call set_MyToolStripAddBefore(False)
 
@@ -153,14 +153,14 @@ Partial Public Class FormChangeDataSource
         ' With no solution or no client the picker is never shown; a client that is not a
         ' DataSourceClient throws at the cast rather than reaching the check.
         If Me.Solution Is Nothing Then Exit Sub
-        Dim rDataSourceClient As DataSourceClient = CType(Me.Solution.Client, DataSourceClient)
+        Dim rDataSourceClient As DataSourceClient = CType(Me.Solution.DataSourceClient, DataSourceClient)
         If rDataSourceClient Is Nothing Then Exit Sub
 
         Using rDialogOpen As New Cydalio.Win.Connection.DialogSelectDataSource(rDataSourceClient, CType(Me.image_list_button_32x32, ImageList), "MSOLAP", Caller.ColorSchema, Me)
-            rDialogOpen.Initialize(UserProfile.UserRoles)
-            If rDialogOpen.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            rDialogOpen.ShowDialog()
+            If rDialogOpen.DialogOk Then
                 ' The selection is read inside the Using block, before the picker is disposed.
-                rDataSource = CType(rDialogOpen.Solution, DataSource)
+                rDataSource = CType(rDialogOpen.DataSource, DataSource)
             End If
         End Using
         ' A cancelled picker leaves the previous find source, tree and host text as they were.

@@ -19,7 +19,7 @@ Partial Public Class FormChangeDataSource
       MyDialog.ShowDialog(Me)
       ' Cancelling, or a selection without a data source, leaves the current replacement and text
       ' boxes unchanged.
-      If MyDialog.Selected AndAlso MyDialog.DataSource IsNot Nothing Then
+      If MyDialog.DialogOk AndAlso MyDialog.DataSource IsNot Nothing Then
         MyDataSource = MyDialog.DataSource
       End If
     End Using
@@ -43,7 +43,7 @@ Partial Public Class FormChangeDataSource
     ' BeginUpdate comes after Clear, and ExpandAll runs before EndUpdate, so the tree repaints
     ' once.
     mvarTreeView.BeginUpdate()
-    MySolutionNode = mvarTreeView.Nodes.Add(Solution.Name)
+    MySolutionNode = mvarTreeView.Nodes.Add(Solution.DisplayName)
     MySolutionNode.SelectedImageIndex = 23
     MySolutionNode.ImageIndex = 23
     'tag data
@@ -69,7 +69,7 @@ Partial Public Class FormChangeDataSource
 
     If MySolutionFolder IsNot Nothing Then
 
-      Dim MyFolderNode As New TreeNode(MySolutionFolder.FolderName)
+      Dim MyFolderNode As New TreeNode(MySolutionFolder.DisplayName)
       MyFolderNode.SelectedImageIndex = 9
       MyFolderNode.ImageIndex = 9
       'tag data
@@ -106,9 +106,9 @@ Partial Public Class FormChangeDataSource
     If SolutionFolder.Count <= 0 Then Exit Sub
 
     For Each RecursiveSolFolder In SolutionFolder
-      ' A folder hidden by its license is skipped along with everything beneath it.
-      If RecursiveSolFolder.VisibleLicense Then
-        Node = New TreeNode(RecursiveSolFolder.FolderName)
+      ' A folder that is not valid is skipped along with everything beneath it.
+      If RecursiveSolFolder.IsValid Then
+        Node = New TreeNode(RecursiveSolFolder.DisplayName)
         Node.SelectedImageIndex = 9
         Node.ImageIndex = 9
         'tag data
@@ -140,8 +140,8 @@ Partial Public Class FormChangeDataSource
 
     'Add files
     For Each SolutionFile In SolutionFiles
-      If SolutionFile.VisibleLicense Then
-        Node = New TreeNode(SolutionFile.FileNameWithoutExt)
+      If SolutionFile.IsValid Then
+        Node = New TreeNode(SolutionFile.Name)
         Node.SelectedImageIndex = 36
         Node.ImageIndex = 36
         'tag data
@@ -173,19 +173,19 @@ Partial Public Class FormChangeDataSource
           HasPanels = (MyGroupType.ReportPanelTypes IsNot Nothing AndAlso MyGroupType.ReportPanelTypes.Count > 0)
           If HasPanels Then
             For Each MyPanelType In MyGroupType.ReportPanelTypes
-              If MyPanelType.Panel IsNot Nothing Then
+              If MyPanelType.Tag IsNot Nothing Then
                 ' A node is added for every panel type with a panel. Only exact ReportPanel
                 ' instances get a tag and can be bolded and checked.
-                MyGroupNode = New TreeNode(MyPanelType.PanelName, 36, 36)
-                If MyPanelType.Panel IsNot Nothing AndAlso MyPanelType.Panel.GetType Is GetType(ReportPanel) Then
-                  MyPanel = CType(MyPanelType.Panel, ReportPanel)
+                MyGroupNode = New TreeNode(MyPanelType.Text, 36, 36)
+                If MyPanelType.Tag IsNot Nothing AndAlso MyPanelType.Tag.GetType Is GetType(ReportPanel) Then
+                  MyPanel = CType(MyPanelType.Tag, ReportPanel)
                   'tag data
                   MyGroupNode.Tag = MyPanelType
                   If MyPanel.DataSource IsNot Nothing Then
                     ' Panels are matched to the chosen data source by name only.
                     ' mvarFindDataSource must be set before scanning; if it is Nothing, the
                     ' exception is swallowed below and the rest of this file's panels are skipped.
-                    HasPanels = MyPanel.DataSource.Name.Equals(mvarFindDataSource.Name)
+                    HasPanels = MyPanel.DataSource.DisplayName.Equals(mvarFindDataSource.DisplayName)
                     If HasPanels Then
                       ' A new bold font is created for each matching node.
                       Dim MyFont As New Font(mvarTreeView.Font, FontStyle.Bold)

@@ -61,8 +61,8 @@ Partial Public Class FormChangeDataSource
                     ThisReportPanelType = CType(ThisTreeNode.Tag, ReportPanelType)
                     ' Only panels whose type is exactly ReportPanel are repointed; a subclass
                     ' fails this GetType comparison and is skipped.
-                    If Not ThisReportPanelType.ReportPanel Is Nothing AndAlso ThisReportPanelType.ReportPanel.GetType() Is GetType(ReportPanel) Then
-                        ThisReportPanel = CType(ThisReportPanelType.ReportPanel, ReportPanel)
+                    If Not ThisReportPanelType.Tag Is Nothing AndAlso ThisReportPanelType.Tag.GetType() Is GetType(ReportPanel) Then
+                        ThisReportPanel = CType(ThisReportPanelType.Tag, ReportPanel)
                         ThisReportPanel.ChangeDataSource(mvarReplaceDataSource)
                     End If
                 End If
