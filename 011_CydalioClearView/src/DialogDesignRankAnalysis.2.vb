@@ -23,7 +23,7 @@ Partial Public Class DialogDesignRankAnalysis
 
 #Region "   Constructors    "
     ''' <summary>
-    ''' The data source must be a Cube, because the constructor casts it to one.
+    ''' The dialog works on the data source's cube.
     ''' </summary>
     Public Sub New(ByRef MyCaller As IPowerPanel, ByRef MyDataSource As DataSource)
         InitializeComponent()
@@ -32,13 +32,11 @@ Partial Public Class DialogDesignRankAnalysis
         mvarFirstPass = True
         mvarCaller = MyCaller
         mvarDataSource = MyDataSource
-        ' CType throws InvalidCastException when the data source is not a Cube, and a Nothing data
-        ' source passes through as Nothing.
-        mvarCube = CType(Me.mvarDataSource, Cube)
+        mvarCube = Me.mvarDataSource.Cube
         ' The parser builder takes the cube, so it has to be created after the cast.
         Me.mvarParserBuilder = New ParserBuilder(mvarCube)
         OnPropertiesApplied()
-        Me.LoadLocalization()
+        Me.ResetLanguage()
         mvarFirstPass = False
     End Sub
 #End Region

@@ -35,15 +35,14 @@ Partial Public Class DialogDesignRankAnalysis
 
         mvarCaller = MyCaller
 
-        Me.Caption = MyCaller.Caption
+        Me.Text = CType(MyCaller, Form).Text
 
         ' Lets the form see key events before the focused control does.
         Me.KeyPreview = True
 
-        ' The same RSData object serves as data source and as cube. The casts fail if the runtime
-        ' type supports neither conversion.
-        mvarDataSource = CType(MyRSData, Cydalio.Solutions.DataSource)
-        mvarCube = CType(mvarDataSource, Cydalio.Connectors.Olap.Cube)
+        ' The RSData holds the data source and its cube.
+        mvarDataSource = MyRSData.DataSource
+        mvarCube = MyRSData.Cube
         ' The builder is tied to this cube. Cube is read-only afterwards, so the two stay matched
         ' for the dialog's lifetime.
         mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(mvarCube)

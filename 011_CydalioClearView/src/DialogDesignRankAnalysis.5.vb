@@ -28,8 +28,7 @@ Partial Public Class DialogDesignRankAnalysis
            Try
                ' If this constructor throws, the window stays Nothing, because VB locals start as
                ' Nothing. The Finally guard then skips Dispose.
-               MyFunctionsWindow = New FormFunctions(Me.mvarCube, Me.mvarDataSource, Nothing, MyFunctionName, "", "")
-               MyFunctionsWindow.SuperToolTip = Me.mySuperToolTip.SuperToolTip
+               MyFunctionsWindow = New FormFunctions(Me.mvarCube, Me.ColorSchema, Nothing, MyFunctionName, "", "")
                MyFunctionsWindow.ShowDialog(Me)
 
                ' Only a confirmed window yields a function. On cancel the caller gets Nothing and
@@ -55,8 +54,7 @@ Partial Public Class DialogDesignRankAnalysis
 			If MyParserFunction Is Nothing Then
 				MyFunction = Nothing
                Else
-                   MyFunctionsWindow = New FormFunctions(Me.mvarCube, MyParserFunction, Me.mvarDataSource)
-                   MyFunctionsWindow.SuperToolTip = Me.mySuperToolTip.SuperToolTip
+                   MyFunctionsWindow = New FormFunctions(Me.mvarCube, MyParserFunction, Me.ColorSchema)
                    MyFunctionsWindow.ShowDialog(Me)
 
                    If MyFunctionsWindow.DialogOk Then

@@ -27,9 +27,9 @@ Partial Public Class DialogDesignRankAnalysis
     ' User interface maneuvers
     Public Property ColorSchema() As Constants.ColorSchemaEnum Implements IColorSchema.ColorSchema
         Get
-            ' The colour scheme is always read from the cube component. Assigning this property
+            ' The colour scheme is always read from the caller. Assigning this property
             ' leaves the dialog unchanged.
-            Return Me.PerspectiveCubeComponent.ColorSchema
+            Return Me.mvarCaller.ColorSchema
         End Get
         Set(ByVal MyValue As Constants.ColorSchemaEnum)
 
@@ -38,9 +38,9 @@ Partial Public Class DialogDesignRankAnalysis
 
     Public Property ShowToolTips() As Boolean Implements ISuperToolTip.ShowToolTips
         Get
-            ' Tooltip visibility always follows the cube component. Assigning this property has no
+            ' Tooltip visibility always follows the caller. Assigning this property has no
             ' effect.
-            Return Me.PerspectiveCubeComponent.ShowToolTips
+            Return Me.mvarCaller.ShowToolTips
         End Get
         Set(ByVal value As Boolean)
 
@@ -49,21 +49,21 @@ Partial Public Class DialogDesignRankAnalysis
 
     Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements ISuperToolTip.C1SuperTooltip
         Get
-            ' CType throws InvalidCastException if the component's tooltip is not a
+            ' CType throws InvalidCastException if the caller's tooltip is not a
             ' C1SuperTooltip.
-            Return CType(Me.PerspectiveCubeComponent.C1SuperTooltip, C1.Win.C1SuperTooltip.C1SuperTooltip)
+            Return CType(Me.mvarCaller.C1SuperTooltip, C1.Win.C1SuperTooltip.C1SuperTooltip)
         End Get
     End Property
 
     Public ReadOnly Property License() As Constants.LicenseEnum Implements Common.ILicense.License
         Get
-            Return Me.PerspectiveCubeComponent.License
+            Return Me.mvarCaller.License
         End Get
     End Property
 
     ''' <summary>
-    ''' ResetLanguage reads GlobalParameters.Languages, not this property, so setting this property
-    ''' alone does not relabel the dialog.
+    ''' ResetLanguage reads this property; setting it alone does not relabel the dialog until
+    ''' ResetLanguage runs.
     ''' </summary>
     Public Property Languages() As Constants.LanguageEnum Implements Common.ILocalization.Languages
 
@@ -74,12 +74,12 @@ Partial Public Class DialogDesignRankAnalysis
 
             ' The tab control is given the language before SetLanguage is called with the same
             ' value.
-            Me.TabCubeObjects.Languages = Cydalio.Common.GlobalParameters.Languages
-            Me.TabCubeObjects.SetLanguage(Cydalio.Common.GlobalParameters.Languages)
+            Me.TabCubeObjects.Languages = Me.Languages
+            Me.TabCubeObjects.SetLanguage(Me.Languages)
 
-            Me.ButtonOK.Text = Cydalio.Common.Captions.OK
-            Me.ButtonCancel.Text = Cydalio.Common.Captions.Cancel
-            Me.ButtonHelp.Text = Cydalio.Common.Captions.Help
+            Me.ButtonOK.Text = My.Resources.PowerPanels.ELEMENT_ACCEPT
+            Me.ButtonCancel.Text = My.Resources.PowerPanels.ELEMENT_CANCEL
+            Me.ButtonHelp.Text = My.Resources.PowerPanels.ELEMENT_HELP
 
         Catch Exc As Exception
         End Try
