@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from DialogDesignRankAnalysis.3.vb.
+' DialogDesignRankAnalysis: its cube browsers and data lists, made on first read (OnPropertiesApplied in DialogDesignRankAnalysis.Gaps.vb places them); moved line for line from DialogDesignRankAnalysis.3.vb.
 
 Imports Cydalio.OlapParser
 Imports Cydalio.Win.Connection.Olap
@@ -12,14 +12,12 @@ Partial Public Class DialogDesignRankAnalysis
     Public ReadOnly Property DimensionsSource() As DimOlapReport
         Get
 
-            If Me.PanelDimensions Is Nothing Then
-                Me.PanelDimensions = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.Smart, Cydalio.Win.OLAP.DimensionDisplayDepth.Three, Cydalio.Win.OLAP.DimensionUsage.None)
-                Me.PanelDimensions.SelectedArea = Cydalio.Win.OLAP.DimensionAreaEnum.RowsAxis
-                Me.PanelDimensions.ShowCube(Me.Cube)
-                Me.PanelDimensions.Dock = DockStyle.Fill
+            If Me.mvarDimensionsSource Is Nothing Then
+                Me.mvarDimensionsSource = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.Dimensions, Cydalio.Win.OLAP.DimensionDisplayDepth.LevelsAndMembers, Cydalio.Win.OLAP.DimensionUsage.Default)
+                Me.mvarDimensionsSource.Dock = DockStyle.Fill
             End If
 
-            Return Me.PanelDimensions
+            Return Me.mvarDimensionsSource
         End Get
     End Property
 
@@ -28,14 +26,12 @@ Partial Public Class DialogDesignRankAnalysis
     ''' </summary>
     Public ReadOnly Property MeasureSource() As DimOlapReport
         Get
-            If Me.PanelMeasures Is Nothing Then
-                Me.PanelMeasures = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.Measures, Cydalio.Win.OLAP.DimensionDisplayDepth.Three, Cydalio.Win.OLAP.DimensionUsage.None)
-                Me.PanelMeasures.SelectedArea = Cydalio.Win.OLAP.DimensionAreaEnum.RowsAxis
-                Me.PanelMeasures.ShowCube(Me.Cube)
-                Me.PanelMeasures.Dock = DockStyle.Fill
+            If Me.mvarMeasureSource Is Nothing Then
+                Me.mvarMeasureSource = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.Measures, Cydalio.Win.OLAP.DimensionDisplayDepth.LevelsAndMembers, Cydalio.Win.OLAP.DimensionUsage.Default)
+                Me.mvarMeasureSource.Dock = DockStyle.Fill
             End If
 
-            Return Me.PanelMeasures
+            Return Me.mvarMeasureSource
         End Get
     End Property
 
@@ -45,14 +41,12 @@ Partial Public Class DialogDesignRankAnalysis
     Public ReadOnly Property NamedSetSource() As DimOlapReport
         Get
 
-            If Me.PanelNamedSets Is Nothing Then
-                Me.PanelNamedSets = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.NamedSet, Cydalio.Win.OLAP.DimensionDisplayDepth.Three, Cydalio.Win.OLAP.DimensionUsage.None)
-                Me.PanelNamedSets.SelectedArea = Cydalio.Win.OLAP.DimensionAreaEnum.RowsAxis
-                Me.PanelNamedSets.ShowCube(Me.Cube)
-                Me.PanelNamedSets.Dock = DockStyle.Fill
+            If Me.mvarNamedSetSource Is Nothing Then
+                Me.mvarNamedSetSource = New DimOlapReport(Me.Cube, Cydalio.Win.OLAP.DimensionDisplayMode.NamedSets, Cydalio.Win.OLAP.DimensionDisplayDepth.LevelsAndMembers, Cydalio.Win.OLAP.DimensionUsage.Default)
+                Me.mvarNamedSetSource.Dock = DockStyle.Fill
             End If
 
-            Return Me.PanelNamedSets
+            Return Me.mvarNamedSetSource
         End Get
     End Property
 
@@ -64,7 +58,6 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             If mvarRowData Is Nothing Then
                 mvarRowData = New DataRankAnalysis(Me, DataRankAnalyisEnum.RowData)
-                mvarRowData.ShowCube(Me.Cube)
             End If
 
             Return mvarRowData
@@ -78,7 +71,6 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             If mvarStartMemberData Is Nothing Then
                 mvarStartMemberData = New DataRankAnalysis(Me, DataRankAnalyisEnum.StartMemberData)
-                mvarStartMemberData.ShowCube(Me.Cube)
             End If
 
             Return mvarStartMemberData
@@ -92,7 +84,6 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             If mvarEndMemberData Is Nothing Then
                 mvarEndMemberData = New DataRankAnalysis(Me, DataRankAnalyisEnum.EndMemberData)
-                mvarEndMemberData.ShowCube(Me.Cube)
             End If
 
             Return mvarEndMemberData
@@ -103,7 +94,6 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             If mvarMeasureData Is Nothing Then
                 mvarMeasureData = New DataRankAnalysis(Me, DataRankAnalyisEnum.MeasureData)
-                mvarMeasureData.ShowCube(Me.Cube)
             End If
 
             Return mvarMeasureData
@@ -114,7 +104,6 @@ Partial Public Class DialogDesignRankAnalysis
         Get
             If mvarFilterData Is Nothing Then
                 mvarFilterData = New DataRankAnalysis(Me, DataRankAnalyisEnum.FilterData)
-                mvarFilterData.ShowCube(Me.Cube)
             End If
 
             Return mvarFilterData

@@ -1,3 +1,4 @@
+' Left out (README): written for another rank analysis designer (GridInstances/Definitions/Scores/Weights/Filters that no designer of this dialog creates); the dialog's own UpdateData is in DialogDesignRankAnalysis.Gaps.vb.
 Imports Cydalio.Common.Constants
 
 Imports Cydalio.BIAnalysis

@@ -80,36 +80,13 @@ Partial Public Class DialogDesignRankAnalysis
 
 #Region "Protected Methods"
 
-       Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-           ' On the first confirm there is no RSData yet, so one is built on the data source.
-           ' Later confirms call OnDisposing on each old behavior before it is overwritten below.
-           If mvarRSData Is Nothing Then
-               mvarRSData = New Cydalio.BIAnalysis.RankStability.RSData(mvarDataSource)
-           Else
-               Me.mvarRSData.RankCalcField.OnDisposing()
-               Me.mvarRSData.GroupXAxisBehavior.OnDisposing()
-               Me.mvarRSData.IDXAxisBehavior.OnDisposing()
-               Me.mvarRSData.DateStartXAxisBehavior.OnDisposing()
-               Me.mvarRSData.DateEndXAxisBehavior.OnDisposing()
-		End If
-           ' Each setting takes the behavior its selector holds at the moment of confirming.
-           Me.mvarRSData.RankCalcField = Me.CubeObjectsSourceRankCalcField.Behavior
-           Me.mvarRSData.GroupXAxisBehavior = Me.CubeObjectsSourceGroup.Behavior
-           Me.mvarRSData.IDXAxisBehavior = Me.CubeObjectsSourceID.Behavior
-           Me.mvarRSData.DateStartXAxisBehavior = Me.CubeObjectsSourceDateStart.Behavior
-           Me.mvarRSData.DateEndXAxisBehavior = Me.CubeObjectsSourceDateEnd.Behavior
-
-           Me.Close()
-           Me.mvarDialogOk = True
-
+       Protected Sub OnButtonHelpClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonHelp.Click
        End Sub
-       Protected Sub OnButtonHelpClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-       End Sub
-       Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+       Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
            Me.Close()
            Me.mvarDialogOk = False
        End Sub
-       Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+       Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
            Dim nKeyChar As System.Windows.Forms.Keys
            Dim bSpacePressed As Boolean
            Dim bF1Pressed As Boolean

@@ -1,0 +1,61 @@
+' DialogDesignRankAnalysis: members its own code uses and no file of the first commit holds (issue 12).
+' The designer lays out the cube tabs (PageDimensions, PageMeasures, PageSets) and the five data panels
+' (SPRowData, SPStartMemberData, SPEndMemberData, SPMeasureData, SPFilterData); these members fill them
+' and hand the chosen items to the rank analysis.
+
+Imports Cydalio.OlapParser
+
+Partial Public Class DialogDesignRankAnalysis
+
+    ' Places the cube browsers and the data lists once the caller, data source and cube are known (called by New).
+    Private Sub OnPropertiesApplied()
+        If mvarCube Is Nothing Then Exit Sub
+        Me.PageDimensions.Controls.Add(Me.DimensionsSource)
+        Me.PageMeasures.Controls.Add(Me.MeasureSource)
+        Me.PageSets.Controls.Add(Me.NamedSetSource)
+        PlaceData(Me.SPRowData, Me.RowData, GetType(Cydalio.Connectors.Olap.Member))
+        PlaceData(Me.SPStartMemberData, Me.StartMemberData, GetType(Cydalio.Connectors.Olap.Member))
+        PlaceData(Me.SPEndMemberData, Me.EndMemberData, GetType(Cydalio.Connectors.Olap.Member))
+        PlaceData(Me.SPMeasureData, Me.MeasureData, GetType(Cydalio.Connectors.Olap.Measure))
+        PlaceData(Me.SPFilterData, Me.FilterData, GetType(Cydalio.Connectors.Olap.Member))
+        Me.UpdateData()
+    End Sub
+
+    ' A data list fills its panel and takes the cube objects dropped on it (its Tag names the kind it holds).
+    Private Shared Sub PlaceData(ByVal MyPanel As Cydalio.Win.Controls.SmartPanel, ByVal MyData As DataRankAnalysis, ByVal MyKind As Type)
+        MyData.Dock = DockStyle.Fill
+        MyData.AllowDrop = True
+        MyData.Tag = MyKind.FullName
+        MyPanel.Controls.Add(MyData)
+    End Sub
+
+    ' OK is possible once rows, start and end members and a measure are chosen; filters are optional.
+    Public Sub UpdateData(Optional ByVal MyRecord As Boolean = False) Implements IDesignOlapReport.UpdateData
+        ButtonOK.Enabled = mvarRowData IsNot Nothing AndAlso mvarRowData.Items.Count > 0 AndAlso
+            mvarStartMemberData IsNot Nothing AndAlso mvarStartMemberData.Items.Count > 0 AndAlso
+            mvarEndMemberData IsNot Nothing AndAlso mvarEndMemberData.Items.Count > 0 AndAlso
+            mvarMeasureData IsNot Nothing AndAlso mvarMeasureData.Items.Count > 0
+    End Sub
+
+    ' The rank analysis takes the checked items of each list; a new one is made on the data source the first time.
+    Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
+        If mvarRSData Is Nothing Then mvarRSData = New Cydalio.BIAnalysis.RankStability.RSData(mvarDataSource)
+        mvarRSData.RowData = CheckedObjects(mvarRowData)
+        mvarRSData.StartMemberData = CheckedObjects(mvarStartMemberData)
+        mvarRSData.EndMemberData = CheckedObjects(mvarEndMemberData)
+        mvarRSData.MeasureData = CheckedObjects(mvarMeasureData)
+        mvarRSData.FilterData = CheckedObjects(mvarFilterData)
+        Me.mvarDialogOk = True
+        Me.Close()
+    End Sub
+
+    Private Shared Function CheckedObjects(ByVal MyData As DataRankAnalysis) As ParserObjects
+        Dim MyObjects As New ParserObjects
+        If MyData Is Nothing Then Return MyObjects
+        For Each MyItem As ListViewItem In MyData.Items
+            If MyItem.Checked AndAlso MyItem.Tag IsNot Nothing Then MyObjects.Add(New ParserObject(MyItem.Tag))
+        Next
+        Return MyObjects
+    End Function
+
+End Class
