@@ -55,11 +55,5 @@ Namespace Constants
         PortuguesePortugal = Portuguese_Portugal
         Portuguese = Portuguese_Portugal
         SpanishSpain = Spanish
-        ' The languages 011's options dialog offers besides those above.
-        Bulgarian = 38
-        Chinese = 39
-        Hebrew = 40
-        Thai = 41
-        Vietnamese = 42
     End Enum
 End Namespace
