@@ -52,17 +52,17 @@ Partial Public Class DataOlapReport
                 designObjects = New ParserObjects
                 ' A hierarchy with a single level is added directly. The level-design dialog is
                 ' shown only when there is a choice to make.
-                If designHierarchy.HasMultipleLevels Then
-                    designDialog = New DialogDesignHierarchy(Me, designHierarchy, Nothing, Me.ImageList, Me.ColorSchema, Me)
+                If designHierarchy.Levels.Count > 1 Then
+                    designDialog = New DialogDesignHierarchy(Me, designHierarchy, Nothing, Me.ImageList16, Me.ColorSchema, Me)
                     Using designDialog
                         ' The dialog starts with no preselected objects.
-                        designDialog.SelectedObjects = Nothing
+                        designDialog.Initialize(Nothing)
                         designDialog.ShowDialog()
-                        If designDialog.OK Then
+                        If designDialog.DialogOk Then
                             ' An accepted dialog may still return Nothing, which the check below
                             ' handles. A cancelled one leaves the empty collection, so nothing is
                             ' added.
-                            designObjects = designDialog.SelectedObjects
+                            designObjects = designDialog.ParserObjects
                         End If
                     End Using
                 Else
@@ -79,7 +79,7 @@ Partial Public Class DataOlapReport
             Case MyDataObject.GetType() Is GetType(Level)
                 ' A bare level is accepted only on the row, column and value lists. On a filter
                 ' list it adds nothing, but the owner is still refreshed.
-                Select Case Me.ReportType
+                Select Case Me.DataType
                     Case DataOlapReportEnum.RowData, DataOlapReportEnum.ColumnData, DataOlapReportEnum.ValueData
                         ' Every new entry starts checked, here and in all other cases.
                         levelItem = New ListViewItem
@@ -145,14 +145,14 @@ Partial Public Class DataOlapReport
                 ' owner.
                 If selectedHierarchy Is Nothing Then Return
                 selectedObjects = New ParserObjects
-                Select Case Me.ReportType
+                Select Case Me.DataType
                     Case DataOlapReportEnum.RowData, DataOlapReportEnum.ColumnData, DataOlapReportEnum.ValueData
-                        hierarchyDialog = New DialogDesignHierarchy(Me, selectedHierarchy, Nothing, Me.ImageList, Me.ColorSchema, Me)
+                        hierarchyDialog = New DialogDesignHierarchy(Me, selectedHierarchy, Nothing, Me.ImageList16, Me.ColorSchema, Me)
                         Using hierarchyDialog
-                            hierarchyDialog.SelectedObjects = Nothing
+                            hierarchyDialog.Initialize(Nothing)
                             hierarchyDialog.ShowDialog()
-                            If hierarchyDialog.OK Then
-                                selectedObjects = hierarchyDialog.SelectedObjects
+                            If hierarchyDialog.DialogOk Then
+                                selectedObjects = hierarchyDialog.ParserObjects
                             End If
                         End Using
                         ' A cancelled dialog leaves selectedObjects as the empty collection, and
@@ -163,7 +163,7 @@ Partial Public Class DataOlapReport
                         For Each selectedObject In selectedObjects
                             ' Selections that do not carry an OLAP object are skipped rather than
                             ' added.
-                            If selectedObject.OlapObject Is Nothing Then Continue For
+                            If selectedObject.ServerObject Is Nothing Then Continue For
                             Me.AddParserObject(selectedObject)
                         Next
                     ' Filter reports take individual members instead of levels. Report types not
@@ -174,21 +174,21 @@ Partial Public Class DataOlapReport
                             filterDialog.ImageList = Me.ImageList
                             filterDialog.MultiSelect = True
                             filterDialog.ShowDialog()
-                            If filterDialog.OK Then
-                                selectedObjects = filterDialog.SelectedMembers
+                            If filterDialog.DialogOk Then
+                                selectedObjects = filterDialog.ParserObjects
                             End If
                         End Using
                         If selectedObjects Is Nothing Then Return
                         If selectedObjects.Count <= 0 Then Return
                         For Each filterObject In selectedObjects
-                            If filterObject.OlapObject Is Nothing Then Continue For
+                            If filterObject.ServerObject Is Nothing Then Continue For
                             ' Only exact Member selections become filter entries. Any other
                             ' selected type is dropped.
-                            If Not filterObject.OlapObject.GetType() Is GetType(Member) Then Continue For
+                            If Not filterObject.ServerObject.GetType() Is GetType(Member) Then Continue For
                             filterItem = New ListViewItem
                             filterItem.ImageIndex = 82
-                            filterItem.Text = CType(filterObject.OlapObject, Member).Caption
-                            filterItem.Tag = filterObject.OlapObject
+                            filterItem.Text = CType(filterObject.ServerObject, Member).Caption
+                            filterItem.Tag = filterObject.ServerObject
                             filterItem.Checked = True
                             Me.Items.Add(filterItem)
                         Next
@@ -201,18 +201,18 @@ Partial Public Class DataOlapReport
                 If selectedParserLevel.Level Is Nothing Then Return
                 ' The parser level must wrap a Level, or CType throws here.
                 olapLevel = CType(selectedParserLevel.Level, Level)
-                ' Stays None if the dialog is cancelled. None matches no case below, so the level
+                ' Stays Undefined if the dialog is cancelled. Undefined matches no case below, so the level
                 ' adds nothing.
-                filterOption = FilterOptionEnum.None
+                filterOption = FilterOptionEnum.Undefined
                 searchDialog = New DialogSearchMembersComplex(olapLevel, Me.ColorSchema, False)
                 Using searchDialog
                     searchDialog.ShowDialog(Me)
-                    If searchDialog.OK Then filterOption = searchDialog.FilterOption
+                    If searchDialog.DialogOk Then filterOption = searchDialog.FilterOption
                     Select Case filterOption
                         ' The level is added whole, with no member restriction. Report types other
                         ' than the four listed add nothing.
-                        Case FilterOptionEnum.AllMembers
-                            Select Case Me.ReportType
+                        Case FilterOptionEnum.SelectAll
+                            Select Case Me.DataType
                                 Case DataOlapReportEnum.RowData, DataOlapReportEnum.ColumnData, DataOlapReportEnum.ValueData
                                     Dim axisLevelItem As New ListViewItem
                                     axisLevelItem.ImageIndex = GetLevelImageIndex(olapLevel.LevelType)
@@ -228,7 +228,7 @@ Partial Public Class DataOlapReport
                                     filterLevelItem.Checked = True
                                     Me.Items.Add(filterLevelItem)
                             End Select
-                        Case FilterOptionEnum.SelectMembers, FilterOptionEnum.SearchMembers, FilterOptionEnum.ExcludeMembers
+                        Case FilterOptionEnum.FirstX, FilterOptionEnum.LastX, FilterOptionEnum.Custom
                             Dim conditions As SearchConditions = searchDialog.SearchConditions
                             Dim conditionMember As CVMember = Nothing
                             ' Missing or empty conditions leave conditionMember as Nothing, so
@@ -237,7 +237,7 @@ Partial Public Class DataOlapReport
                                 ' In a filter report, the search conditions are resolved into
                                 ' concrete members through a second dialog. Other report types
                                 ' keep the conditions unresolved inside a CVMember.
-                                If Me.ReportType = DataOlapReportEnum.FilterData Then
+                                If Me.DataType = DataOlapReportEnum.FilterData Then
                                     Dim filterMembers As New ParserObjects
                                     Using memberDialog As New DialogSelectFilterMembers(CType(olapLevel.Hierarchy, Hierarchy), Me.ColorSchema, True)
                                         memberDialog.ImageList = Me.ImageList
@@ -245,8 +245,8 @@ Partial Public Class DataOlapReport
                                         memberDialog.ShowDialog()
                                         ' The outcome recorded here is the one taken when the
                                         ' search dialog was closed.
-                                        If searchDialog.OK Then
-                                            filterMembers = memberDialog.SelectedMembers
+                                        If searchDialog.DialogOk Then
+                                            filterMembers = memberDialog.ParserObjects
                                         End If
                                     End Using
                                     ' Exit Select leaves only the inner Select Case filterOption.

@@ -15,7 +15,7 @@ Partial Public Class DataOlapReport
 
     'Menus
 
-    Private Sub OnMenuDelete(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnMenuDelete(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDelete.Click
         Me.BeginUpdate()
         Try
             If Me.Items Is Nothing Then Exit Sub
@@ -32,7 +32,7 @@ Partial Public Class DataOlapReport
         mvarOwner.UpdateData(True)
     End Sub
 
-    Private Sub MenuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSelectAll.Click
         Try
             If Me.Items Is Nothing Then Exit Sub
             If Me.Items.Count <= 0 Then Exit Sub
@@ -48,11 +48,11 @@ Partial Public Class DataOlapReport
 
 #End Region
 
-    Private Sub MenuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuMoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuMoveDown.Click
         Me.MoveUpDown(False)
     End Sub
 
-    Private Sub MenuMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuMoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuMoveUp.Click
         Me.MoveUpDown(True)
     End Sub
 

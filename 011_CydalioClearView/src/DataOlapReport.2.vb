@@ -20,7 +20,7 @@ Partial Public Class DataOlapReport
 
 #Region " Event Handlers "
     Private Sub DataOlapReport_DragDrop(ByVal MySender As System.Object, _
-        ByVal e As System.Windows.Forms.DragEventArgs)
+        ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
 
         Dim lvItem As ListViewItem
         Dim lvTarget As ListViewItem
@@ -134,7 +134,7 @@ Partial Public Class DataOlapReport
     End Sub
 
     Private Sub DataOlapReport_DragOver(ByVal MySender As System.Object, _
-       ByVal e As System.Windows.Forms.DragEventArgs)
+       ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
         Dim myMember As String
         Dim vResult As Boolean
         Dim bolListItem As Boolean
@@ -232,25 +232,13 @@ Partial Public Class DataOlapReport
 
 
     Private Sub DataOlapReport_ItemDrag(ByVal MySender As System.Object, _
-        ByVal e As System.Windows.Forms.ItemDragEventArgs)
+        ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles Me.ItemDrag
         ' Only Move is offered, which matches the effect DragOver gives internal drags.
         DoDragDrop(e.Item, DragDropEffects.Move)
 
 
     End Sub
 
-    Private Sub DataOlapReport_KeyDown(ByVal MySender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        Dim boDelete As Boolean
-
-
-        boDelete = (e.KeyCode = Keys.Delete)
-
-        If Not boDelete Then Exit Sub
-
-        ' Delete only notifies the owner with no sender. Nothing is removed from the list
-        ' here.
-        OnDatasourceChanged(Nothing, EventArgs.Empty)
-    End Sub
 
 #End Region
 

@@ -16,7 +16,7 @@ Partial Public Class DataOlapReport
 
 
 
-    Private Sub DataOlapReport_MouseUp(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DataOlapReport_MouseUp(ByVal MySender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         Dim pos As Point
         Dim ShowMenu As Boolean
 
@@ -29,7 +29,7 @@ Partial Public Class DataOlapReport
         pos = New Point(e.X, e.Y)
         PopupMenu.Show(Me.PointToScreen(pos))
     End Sub
-    Private Sub DataOlapReport_Resize(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub DataOlapReport_Resize(ByVal MySender As Object, ByVal e As EventArgs) Handles Me.Resize
         ' Columns.Item(0) throws when there are no columns; that case is ignored.
         Try
             Const RIGHT_EDGE As Integer = 5

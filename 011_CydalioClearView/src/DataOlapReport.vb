@@ -108,7 +108,7 @@ Partial Public Class DataOlapReport
 
         ' Details view draws item icons from SmallImageList, so fields show the panel's shared
         ' 16-pixel icons.
-        Me.SmallImageList = mvarOwner.Parent.ImageList16
+        Me.SmallImageList = mvarOwner.Caller.ImageList16
 
         Me.FullRowSelect = True
         Me.MultiSelect = True
@@ -119,11 +119,11 @@ Partial Public Class DataOlapReport
 
     ''' <summary>
     ''' Resolved through the owner on each call instead of being cached, so it follows any
-    ''' change to the owner's Parent.
+    ''' change to the owner's Caller.
     ''' </summary>
     Public ReadOnly Property Caller() As IPowerPanel
         Get
-            Return mvarOwner.Parent
+            Return mvarOwner.Caller
         End Get
     End Property
 

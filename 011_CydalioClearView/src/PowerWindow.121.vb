@@ -229,6 +229,7 @@ Public Enum DataOlapReportEnum
     ColumnData
     FilterData
     SubcubeData
+    ValueData
 End Enum
 
 #End Region
