@@ -20,18 +20,17 @@ Partial Public Class Graph3DStyleSource
             ' With no style nothing is loaded, and the controls keep whatever state they had.
             mvarBoolean = MyStyle Is Nothing
             If mvarBoolean = True Then Exit Try
-            txtFont.Enabled = False
-            btnBorderColor.Enabled = False
-            cboAlignHorz.Enabled = False
-            cboAlignVert.Enabled = False
-            cboHatchStyle.Enabled = False
-            cboBorderThickness.Enabled = False
-            btnFont.Enabled = False
-            lblAlignment.Enabled = False
-            lblBorder.Enabled = False
-            btnBackColor2.Enabled = False
-            txtFont.Enabled = False
-            btnBorderColor.Enabled = False
+            TBFONT.Enabled = False
+            ButtonBorderColor.Enabled = False
+            CboHorizontal.Enabled = False
+            CboVertical.Enabled = False
+            CboHatch.Enabled = False
+            NUDBorderWidth.Enabled = False
+            ButtonFont.Enabled = False
+            GHBorder.Enabled = False
+            ButtonBackColor2.Enabled = False
+            TBFONT.Enabled = False
+            ButtonBorderColor.Enabled = False
             ' In plot area mode only the first back color is loaded, taken from the chart area
             ' itself. The font, border, alignment and hatch controls stay disabled.
             mvarBoolean = Me.IsPlotAreaSelected
@@ -39,31 +38,30 @@ Partial Public Class Graph3DStyleSource
                 mvarGraph = CType(Me.Caller, PivotGraph3D)
                 mvarBoolean = mvarGraph Is Nothing
                 If mvarBoolean = True Then Exit Try
-                btnBackColor1.BackColor = mvarGraph.Chart3D.ChartArea.BackColor
+                ButtonBackcolor1.BackColor = mvarGraph.Chart3D.ChartArea.BackColor
             Else
-                txtFont.Enabled = True
-                btnBorderColor.Enabled = True
-                cboAlignHorz.Enabled = True
-                cboAlignVert.Enabled = True
-                cboHatchStyle.Enabled = True
-                cboBorderThickness.Enabled = True
-                btnFont.Enabled = True
-                lblAlignment.Enabled = True
-                lblBorder.Enabled = True
-                btnBackColor1.BackColor = MyStyle.BackColor
-                btnBackColor2.BackColor = MyStyle.BackColor2
-                txtFont.Font = MyStyle.Font
-                btnForeColor.BackColor = MyStyle.ForeColor
-                btnBorderColor.BackColor = MyStyle.Border.Color
+                TBFONT.Enabled = True
+                ButtonBorderColor.Enabled = True
+                CboHorizontal.Enabled = True
+                CboVertical.Enabled = True
+                CboHatch.Enabled = True
+                NUDBorderWidth.Enabled = True
+                ButtonFont.Enabled = True
+                GHBorder.Enabled = True
+                ButtonBackcolor1.BackColor = MyStyle.BackColor
+                ButtonBackColor2.BackColor = MyStyle.BackColor2
+                TBFONT.Font = MyStyle.Font
+                ButtonForeColor.BackColor = MyStyle.ForeColor
+                ButtonBorderColor.BackColor = MyStyle.Border.Color
                 ' Each SelectedIndex is the raw enum value, so the combo items must follow the
                 ' enum order from zero. A value past the list end throws and leaves the remaining
                 ' controls unloaded.
-                cboGradientStyle.SelectedIndex = CInt(MyStyle.GradientStyle)
-                cboAlignHorz.SelectedIndex = CInt(MyStyle.AlignHorz)
-                cboAlignVert.SelectedIndex = CInt(MyStyle.AlignVert)
-                cboHatchStyle.SelectedIndex = CInt(MyStyle.HatchStyle)
-                cboBorderThickness.SelectedIndex = CInt(MyStyle.Border.Thickness)
-                txtRotation.Text = MyStyle.Rotation.ToString()
+                CboGradient.SelectedIndex = CInt(MyStyle.GradientStyle)
+                CboHorizontal.SelectedIndex = CInt(MyStyle.AlignHorz)
+                CboVertical.SelectedIndex = CInt(MyStyle.AlignVert)
+                CboHatch.SelectedIndex = CInt(MyStyle.HatchStyle)
+                NUDBorderWidth.Value = CInt(MyStyle.Border.Thickness)
+                CboRotation.Text = MyStyle.Rotation.ToString()
             End If
         Catch ex As Exception
         End Try
@@ -80,7 +78,7 @@ Partial Public Class Graph3DStyleSource
         End Get
     End Property
 
-    Private Sub CboSelectedArea_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CboSelectedArea_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboSelectedArea.SelectedIndexChanged
         Dim mvarSelectedItem As ComboItemStyle
         Dim mvarSelectedObject As Object
         Dim mvarBooleanValue As Boolean
@@ -146,7 +144,7 @@ Partial Public Class Graph3DStyleSource
 
 #Region "Control1_EventHandlers"
 
-    Private Sub OnButtonBackcolor1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonBackcolor1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonBackcolor1.Click
         Dim mvarGraph As PivotGraph3D
         Dim mvarBoolean As Boolean
         ' A selected style is required even when the plot area color is the one being changed.
@@ -154,11 +152,11 @@ Partial Public Class Graph3DStyleSource
         If mvarBoolean = True Then Exit Sub
         ' set the current selected color
         Me.ColorDialog1.FullOpen = True
-        Me.ColorDialog1.Color = Me.btnBackColor1.BackColor
+        Me.ColorDialog1.Color = Me.ButtonBackcolor1.BackColor
         mvarBoolean = Me.ColorDialog1.ShowDialog = DialogResult.OK
         If mvarBoolean = True Then
             ' the end user pressed ok. Save the selected color in the color indicator 
-            Me.btnBackColor1.BackColor = Me.ColorDialog1.Color
+            Me.ButtonBackcolor1.BackColor = Me.ColorDialog1.Color
             mvarBoolean = Me.IsPlotAreaSelected
             ' The plot area color goes to the chart's ChartArea, not to the selected style.
             If mvarBoolean = True Then
@@ -172,17 +170,17 @@ Partial Public Class Graph3DStyleSource
         End If
     End Sub
 
-    Private Sub OnButtonBackColor2(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonBackColor2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonBackColor2.Click
         Dim mvarBoolean As Boolean
         mvarBoolean = Me.Style Is Nothing
         If mvarBoolean = True Then Exit Sub
         ' set the current selected color
         Me.ColorDialog1.FullOpen = True
-        Me.ColorDialog1.Color = Me.btnBackColor2.BackColor
+        Me.ColorDialog1.Color = Me.ButtonBackColor2.BackColor
         mvarBoolean = Me.ColorDialog1.ShowDialog = DialogResult.OK
         If mvarBoolean = True Then
             ' the end user pressed ok. Save the selected color in the color indicator 
-            Me.btnBackColor2.BackColor = Me.ColorDialog1.Color
+            Me.ButtonBackColor2.BackColor = Me.ColorDialog1.Color
             mvarBoolean = Me.IsPlotAreaSelected
             ' With the plot area selected only the swatch changes; nothing is written to the
             ' style.
@@ -191,17 +189,17 @@ Partial Public Class Graph3DStyleSource
         End If
     End Sub
 
-    Private Sub OnButtonFont(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonFont(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonFont.Click
         Dim mvarBoolean As Boolean
         mvarBoolean = Me.Style Is Nothing
         If mvarBoolean = True Then Exit Sub
-        Me.FontDialog1.Font = Me.txtFont.Font
+        Me.FontDialog1.Font = Me.TBFONT.Font
         ' Any dialog result other than Cancel is taken as acceptance.
         mvarBoolean = Not (Me.FontDialog1.ShowDialog = DialogResult.Cancel)
         If mvarBoolean = True Then
             ' The text box shows only the family name; the full font, with size and style, goes to
             ' the style.
-            Me.txtFont.Text = Me.FontDialog1.Font.FontFamily.Name
+            Me.TBFONT.Text = Me.FontDialog1.Font.FontFamily.Name
             Me.Style.Font = Me.FontDialog1.Font
         End If
     End Sub

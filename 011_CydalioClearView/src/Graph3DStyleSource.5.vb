@@ -10,7 +10,7 @@ Partial Public Class Graph3DStyleSource
 
 #Region "Graph Style Properties"
 
-    Private Sub OnButtonForeColor(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonForeColor(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonForeColor.Click
         Dim Styles As Cydalio.Win.OLAP.PivotGraph3D
         Dim ApplyToGraph As Boolean
 
@@ -19,10 +19,10 @@ Partial Public Class Graph3DStyleSource
 
         Me.ColorDialog1.FullOpen = True
         ' The dialog opens on the button's colour, which acts as the current value.
-        Me.ColorDialog1.Color = Me.btnForeColor.BackColor
+        Me.ColorDialog1.Color = Me.ButtonForeColor.BackColor
 
         If Me.ColorDialog1.ShowDialog = DialogResult.OK Then
-            Me.btnForeColor.BackColor = Me.ColorDialog1.Color
+            Me.ButtonForeColor.BackColor = Me.ColorDialog1.Color
 
             ApplyToGraph = Me.IsChartStyle
 
@@ -39,15 +39,15 @@ Partial Public Class Graph3DStyleSource
 
     End Sub
 
-    Private Sub OnButtonBorderColor(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonBorderColor(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonBorderColor.Click
 
         If Me.Style Is Nothing Then Exit Sub
 
         Me.ColorDialog1.FullOpen = True
-        Me.ColorDialog1.Color = Me.btnBorderColor.BackColor
+        Me.ColorDialog1.Color = Me.ButtonBorderColor.BackColor
 
         If Me.ColorDialog1.ShowDialog = DialogResult.OK Then
-            Me.btnBorderColor.BackColor = Me.ColorDialog1.Color
+            Me.ButtonBorderColor.BackColor = Me.ColorDialog1.Color
             ' Border colour always goes to Style, even in chart-style mode.
             Me.Style.Border.Color = Me.ColorDialog1.Color
         End If

@@ -1,3 +1,4 @@
+' Left out (README): the border width handler of another style design (GetInputGroup, GetFrameStyle, SetFrameStyleWidth, which no file holds); nothing wires it.
 Option Strict Off
 Option Explicit On
 

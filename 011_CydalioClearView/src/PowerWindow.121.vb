@@ -237,7 +237,7 @@ End Enum
 #Region " Public graph selected style types "
 
 ''' <summary>
-''' Matches PivotGraphSelectedStyleEnum one for one, Chart = 0 through ColorSchema = 7. Changing one
+''' Matches PivotGraphSelectedStyleEnum one for one, Chart = 0 through Axis = 8. Changing one
 ''' list alone breaks any integer cast between the two.
 ''' </summary>
 Public Enum PivotGraph3DSelectedStyleEnum
@@ -249,6 +249,7 @@ Public Enum PivotGraph3DSelectedStyleEnum
     Footer
     ChartLabels
     ColorSchema
+    Axis
 End Enum
 
 ''' <summary>
@@ -263,6 +264,7 @@ Public Enum PivotGraphSelectedStyleEnum
     Footer
     ChartLabels
     ColorSchema
+    Axis
 End Enum
 
 #End Region

@@ -1,0 +1,26 @@
+' Graph3DStyleSource: members its own code uses and no file of the first commit holds (issue 12).
+
+Imports C1.Win.C1Chart3D
+
+Partial Public Class Graph3DStyleSource
+
+    ' The styles the area list offers, by the name it shows them under.
+    Private ReadOnly Property ItemStyles() As Dictionary(Of String, Style)
+        Get
+            Dim MyStyles As New Dictionary(Of String, Style)
+            For Each MyItem As Object In Me.CboSelectedArea.Items
+                If TypeOf MyItem Is ComboItemStyle Then MyStyles(CType(MyItem, ComboItemStyle).DisplayName) = CType(MyItem, ComboItemStyle).Style
+            Next
+            Return MyStyles
+        End Get
+    End Property
+
+    ' True when the chart's own style is the one selected in the area list.
+    Private ReadOnly Property IsChartStyle() As Boolean
+        Get
+            Dim MyItem As Object = Me.CboSelectedArea.SelectedItem
+            Return TypeOf MyItem Is ComboItemStyle AndAlso CType(MyItem, ComboItemStyle).DisplayName = STYLE_NAME_CHART
+        End Get
+    End Property
+
+End Class
