@@ -34,70 +34,70 @@ Partial Class GraphStyleSource
         Try
 
             '1
-            If Me.C1InputPanelStyleBackground.Items.Count = 0 Then
+            If Me.CboGradient.Items.Count = 0 Then
                 '** Add Background Gradient items
                 For Each GradientEnum As C1.Win.C1Chart.GradientStyleEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.GradientStyleEnum))
                     ' Each list is filled only while it is empty, so calling this again keeps the
                     ' items and the user's choice. Items follow Enum.GetValues order, which is
                     ' sorted by underlying value.
-                    Me.C1InputPanelStyleBackground.Items.Add(New C1.Win.C1InputPanel.InputOption(GradientEnum.ToString))
+                    Me.CboGradient.Items.Add(New C1.Win.C1InputPanel.InputOption(GradientEnum.ToString))
                 Next
-                Me.C1InputPanelStyleBackground.SelectedIndex = 0
+                Me.CboGradient.SelectedIndex = 0
             End If
 
             '2
-            If Me.C1InputPanelStyleBackgroundHatch.Items.Count = 0 Then
+            If Me.CboHatch.Items.Count = 0 Then
                 '** Add Background Hatch Style items
                 For Each HatchEnum As C1.Win.C1Chart.HatchStyleEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.HatchStyleEnum))
-                    Me.C1InputPanelStyleBackgroundHatch.Items.Add(New C1.Win.C1InputPanel.InputOption(HatchEnum.ToString))
+                    Me.CboHatch.Items.Add(New C1.Win.C1InputPanel.InputOption(HatchEnum.ToString))
                 Next
-                Me.C1InputPanelStyleBackgroundHatch.SelectedIndex = 0
+                Me.CboHatch.SelectedIndex = 0
             End If
 
             '3
-            If Me.C1InputPanelStylesAxisXPosition.Items.Count = 0 Then
+            If Me.CboHorizontal.Items.Count = 0 Then
                 For Each HorzAlignEnum As C1.Win.C1Chart.AlignHorzEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.AlignHorzEnum))
-                    Me.C1InputPanelStylesAxisXPosition.Items.Add(New C1.Win.C1InputPanel.InputOption(HorzAlignEnum.ToString))
+                    Me.CboHorizontal.Items.Add(New C1.Win.C1InputPanel.InputOption(HorzAlignEnum.ToString))
                 Next
-                Me.C1InputPanelStylesAxisXPosition.SelectedIndex = 0
+                Me.CboHorizontal.SelectedIndex = 0
             End If
 
             '4
-            If Me.C1InputPanelStylesAxisYPosition.Items.Count = 0 Then
+            If Me.CboVertical.Items.Count = 0 Then
                 For Each VertAlignEnum As C1.Win.C1Chart.AlignVertEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.AlignVertEnum))
-                    Me.C1InputPanelStylesAxisYPosition.Items.Add(New C1.Win.C1InputPanel.InputOption(VertAlignEnum.ToString))
+                    Me.CboVertical.Items.Add(New C1.Win.C1InputPanel.InputOption(VertAlignEnum.ToString))
                 Next
-                Me.C1InputPanelStylesAxisYPosition.SelectedIndex = 0
+                Me.CboVertical.SelectedIndex = 0
             End If
 
 
             '5
-            If Me.C1InputPanelStylesAxisYAngle.Items.Count = 0 Then
+            If Me.CboRotation.Items.Count = 0 Then
                 For Each OrientationEnum As C1.Win.C1Chart.RotationEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.RotationEnum))
-                    Me.C1InputPanelStylesAxisYAngle.Items.Add(New C1.Win.C1InputPanel.InputOption(OrientationEnum.ToString))
+                    Me.CboRotation.Items.Add(New C1.Win.C1InputPanel.InputOption(OrientationEnum.ToString))
                 Next
-                Me.C1InputPanelStylesAxisYAngle.SelectedIndex = 0
+                Me.CboRotation.SelectedIndex = 0
             End If
 
 
             '6
-            If Me.C1InputPanelStyleBorderStyle.Items.Count = 0 Then
+            If Me.CboBorderStyle.Items.Count = 0 Then
                 For Each BorderStyleEnum As C1.Win.C1Chart.BorderStyleEnum In [Enum].GetValues(GetType(C1.Win.C1Chart.BorderStyleEnum))
-                    Me.C1InputPanelStyleBorderStyle.Items.Add(New C1.Win.C1InputPanel.InputOption(BorderStyleEnum.ToString))
+                    Me.CboBorderStyle.Items.Add(New C1.Win.C1InputPanel.InputOption(BorderStyleEnum.ToString))
                 Next
-                Me.C1InputPanelStyleBorderStyle.SelectedIndex = 0
+                Me.CboBorderStyle.SelectedIndex = 0
             End If
 
 
             '7
-            If Me.C1InputPanelStyleColors.Items.Count = 0 Then
+            If Me.CboColorGeneration.Items.Count = 0 Then
                 For Each ColorGen As C1.Win.C1Chart.ColorGeneration In [Enum].GetValues(GetType(C1.Win.C1Chart.ColorGeneration))
-                    Me.C1InputPanelStyleColors.Items.Add(New C1.Win.C1InputPanel.InputOption(ColorGen.ToString))
+                    Me.CboColorGeneration.Items.Add(New C1.Win.C1InputPanel.InputOption(ColorGen.ToString))
                 Next
-                Me.C1InputPanelStyleColors.SelectedIndex = 0
+                Me.CboColorGeneration.SelectedIndex = 0
                 ' DropDownList limits the entry to the listed schemes, so the index search below
                 ' always refers to a listed item.
-                Me.C1InputPanelStyleColors.ComboBoxStyle = C1.Win.C1InputPanel.InputComboBoxStyle.DropDownList
+                Me.CboColorGeneration.ComboStyle = C1.Win.C1InputPanel.InputComboBoxStyle.DropDownList
             End If
 
         Catch ex As Exception
@@ -119,7 +119,7 @@ Partial Class GraphStyleSource
 
             ' Leaving here skips the style list and axis values, but the colour scheme block below
             ' still runs.
-            If Me.Style2D Is Nothing Then
+            If Me.mvarPivotGraph2D Is Nothing Then
                 Exit Try
             End If
 
@@ -127,18 +127,18 @@ Partial Class GraphStyleSource
             '----------------------------------------------------------------------------------
             '                          I N P U T   P A N E L
             '----------------------------------------------------------------------------------
-            Me.ComboBoxStyles.Items.Clear()
+            Me.CboSelectedArea.Items.Clear()
 
-            If Me.ComboBoxStyles.Items.Count = 0 Then
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.Style, STYLE_NAME_CHART))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.ChartArea.Style, STYLE_NAME_CHART_AREA))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.ChartArea.Style, STYLE_NAME_PLOT_AREA))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.Legend.Style, STYLE_NAME_LEGEND))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.Header.Style, STYLE_NAME_HEADER))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.Footer.Style, STYLE_NAME_FOOTER))
-                Me.ComboBoxStyles.Items.Add(New ComboItemStyle(Me.Style2D.ChartLabels.DefaultLabelStyle, STYLE_NAME_CHART_LABELS))
+            If Me.CboSelectedArea.Items.Count = 0 Then
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.Style, STYLE_NAME_CHART))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.ChartArea.Style, STYLE_NAME_CHART_AREA))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.ChartArea.Style, STYLE_NAME_PLOT_AREA))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.Legend.Style, STYLE_NAME_LEGEND))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.Header.Style, STYLE_NAME_HEADER))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.Footer.Style, STYLE_NAME_FOOTER))
+                Me.CboSelectedArea.Items.Add(New ComboItemStyle(Me.mvarPivotGraph2D.ChartLabels.DefaultLabelStyle, STYLE_NAME_CHART_LABELS))
                 ' The first element stays selected unless the requested style below changes it.
-                Me.ComboBoxStyles.SelectedIndex = 0
+                Me.CboSelectedArea.SelectedIndex = 0
             End If
 
 
@@ -153,24 +153,24 @@ Partial Class GraphStyleSource
                 ' being added above in the order Chart, ChartArea, PlotArea, Legend, Header,
                 ' Footer, ChartLabels. Any value without a matching case keeps the selection at 0.
                 Case 0
-                    Me.ComboBoxStyles.SelectedIndex = 0
+                    Me.CboSelectedArea.SelectedIndex = 0
                 Case 1
-                    Me.ComboBoxStyles.SelectedIndex = 1
+                    Me.CboSelectedArea.SelectedIndex = 1
                 Case 2
-                    Me.ComboBoxStyles.SelectedIndex = 2
+                    Me.CboSelectedArea.SelectedIndex = 2
                 Case 3
-                    Me.ComboBoxStyles.SelectedIndex = 3
+                    Me.CboSelectedArea.SelectedIndex = 3
                 Case 4
-                    Me.ComboBoxStyles.SelectedIndex = 4
+                    Me.CboSelectedArea.SelectedIndex = 4
                 Case 5
-                    Me.ComboBoxStyles.SelectedIndex = 5
+                    Me.CboSelectedArea.SelectedIndex = 5
                 Case 6
-                    Me.ComboBoxStyles.SelectedIndex = 6
+                    Me.CboSelectedArea.SelectedIndex = 6
                 Case 7
-                    Me.ComboBoxStyles.SelectedIndex = 7
+                    Me.CboSelectedArea.SelectedIndex = 7
             End Select
 
-            ObjectKey = Me.ComboBoxStyles.SelectedItem
+            ObjectKey = Me.CboSelectedArea.SelectedItem
 
             If ObjectKey Is Nothing Then
                 Exit Try
@@ -190,15 +190,6 @@ Partial Class GraphStyleSource
             '* Show all styles pane settings
             Call Me.InitialiseControlState(ItemStyle.Style)
 
-            ' Thickness is converted to Decimal because the input panel value is Decimal.
-            Me.C1InputPanelStylesAxisXThickness.Value = CDec(MyPivotGraph2D.ChartArea.AxisX.Thickness)
-            Me.C1InputPanelStylesAxisYThickness.Value = CDec(MyPivotGraph2D.ChartArea.AxisY.Thickness)
-            ' When AxisY2 is hidden the editor shows 0 instead of the axis's stored thickness.
-            Me.C1InputPanelStylesAxisY2Thickness.Value = 0
-
-            If MyPivotGraph2D.ShowAxisY2 Then
-                Me.C1InputPanelStylesAxisY2Thickness.Value = CDec(MyPivotGraph2D.ChartArea.AxisY2.Thickness)
-            End If
 
         Catch ex As Exception
 
@@ -209,7 +200,7 @@ Partial Class GraphStyleSource
         Try
 
             ' The index search runs only when the colour list holds a selection.
-            If Me.C1InputPanelStyleColors.SelectedIndex >= 0 Then
+            If Me.CboColorGeneration.SelectedIndex >= 0 Then
 
                 If Not mvarPivotGraph2D Is Nothing Then
 
@@ -219,7 +210,7 @@ Partial Class GraphStyleSource
 
                         If mvarPivotGraph2D.ColorGeneration = ColorGenEnum Then
                             '** Set
-                            Me.C1InputPanelStyleColors.SelectedIndex = I
+                            Me.CboColorGeneration.SelectedIndex = I
                             Exit For
                         End If
 

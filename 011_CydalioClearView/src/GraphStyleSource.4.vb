@@ -27,15 +27,11 @@ Partial Public Class GraphStyleSource
             ' Options are disabled first. The point-label branch leaves them disabled because
             ' only colours, alignment and rotation apply to point labels. The exit paths also
             ' leave them disabled.
-            Me.CheckBoxOpaque.Enabled = False
             Me.ButtonBorderColor.Enabled = False
-            Me.cboGradientStyle.Enabled = False
-            Me.cboHatchStyle.Enabled = False
-            Me.cboVerticalAlignment.Enabled = False
+            Me.CboGradient.Enabled = False
+            Me.CboHatch.Enabled = False
+            Me.CboVertical.Enabled = False
             Me.cboBorderStyle.Enabled = False
-            Me.CheckBoxBorder.Enabled = False
-            Me.CheckBoxBevel.Enabled = False
-            Me.CheckBoxVisible.Enabled = False
 
             If Me.IsPointLabelSelected Then
 
@@ -43,38 +39,33 @@ Partial Public Class GraphStyleSource
 
                 If MyPivotGraph Is Nothing Then Exit Try
 
-                Me.ButtonBackColor1.Color = MyPivotGraph.CydalioGraph.PointLabel.BackColor
-                Me.ButtonForeColor1.Color = MyPivotGraph.CydalioGraph.PointLabel.ForeColor
-                Me.ButtonBackColor2.Color = MyPivotGraph.CydalioGraph.PointLabel.BackColor2
+                Me.ButtonBackColor1.Color = MyPivotGraph.ChartLabels.DefaultLabelStyle.BackColor
+                Me.ButtonForeColor.Color = MyPivotGraph.ChartLabels.DefaultLabelStyle.ForeColor
+                Me.ButtonBackColor2.Color = MyPivotGraph.ChartLabels.DefaultLabelStyle.BackColor2
                 ' SelectedIndex is taken from the enum's numeric value, so the combo items
                 ' must be in the enum's order. A value out of range throws, the Catch swallows
                 ' it, and the fields after it keep their old values.
-                Me.cboAlignment.SelectedIndex = CInt(MyPivotGraph.CydalioGraph.PointLabel.Alignment)
-                Me.cboRotation.Text = MyPivotGraph.CydalioGraph.PointLabel.Rotation.ToString()
+                Me.CboHorizontal.SelectedIndex = CInt(MyPivotGraph.ChartLabels.DefaultLabelStyle.Alignment)
+                Me.cboRotation.Text = MyPivotGraph.ChartLabels.DefaultLabelStyle.Rotation.ToString()
 
             Else
 
-                Me.CheckBoxOpaque.Enabled = True
                 Me.ButtonBorderColor.Enabled = True
-                Me.cboGradientStyle.Enabled = True
-                Me.cboHatchStyle.Enabled = True
-                Me.cboVerticalAlignment.Enabled = True
+                Me.CboGradient.Enabled = True
+                Me.CboHatch.Enabled = True
+                Me.CboVertical.Enabled = True
                 Me.cboBorderStyle.Enabled = True
-                Me.CheckBoxBorder.Enabled = True
-                Me.CheckBoxBevel.Enabled = True
-                Me.CheckBoxVisible.Enabled = True
 
                 Me.ButtonBackColor1.Color = MyStyle.BackColor
-                Me.ButtonForeColor1.Color = MyStyle.ForeColor
-                Me.CheckBoxOpaque.Checked = MyStyle.Opaque
+                Me.ButtonForeColor.Color = MyStyle.ForeColor
                 Me.ButtonBackColor2.Color = MyStyle.BackColor2
                 Me.ButtonBorderColor.Color = MyStyle.Border.Color
                 ' The same order rule applies here and to the gradient, hatch, vertical
                 ' alignment and border style combos below.
-                Me.cboAlignment.SelectedIndex = CInt(MyStyle.HorizontalAlignment)
-                Me.cboGradientStyle.SelectedIndex = CInt(MyStyle.GradientStyle)
-                Me.cboHatchStyle.SelectedIndex = CInt(MyStyle.HatchStyle)
-                Me.cboVerticalAlignment.SelectedIndex = CInt(MyStyle.VerticalAlignment)
+                Me.CboHorizontal.SelectedIndex = CInt(MyStyle.HorizontalAlignment)
+                Me.CboGradient.SelectedIndex = CInt(MyStyle.GradientStyle)
+                Me.CboHatch.SelectedIndex = CInt(MyStyle.HatchStyle)
+                Me.CboVertical.SelectedIndex = CInt(MyStyle.VerticalAlignment)
                 Me.cboBorderStyle.SelectedIndex = CInt(MyStyle.Border.BorderStyle)
                 Me.cboRotation.Text = MyStyle.Rotation.ToString()
 
@@ -98,7 +89,7 @@ Partial Public Class GraphStyleSource
 
     End Property
 
-    Private Sub CboSelectedArea_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub CboSelectedArea_SelectedIndexChanged(ByVal MySender As Object, ByVal e As System.EventArgs) Handles CboSelectedArea.SelectedIndexChanged
 
         Dim MySelectedItem As ComboItemStyle
         Dim i As Object
@@ -230,7 +221,7 @@ Partial Public Class GraphStyleSource
 
 #Region "Event Handlers"
 
-    Private Sub OnButtonBackcolor1(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonBackcolor1(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonBackcolor1.Click
 
         Dim MyPivotGraph As Cydalio.Win.OLAP.PivotGraph
 
@@ -238,14 +229,14 @@ Partial Public Class GraphStyleSource
         ' edited.
         If Me.Style Is Nothing Then Exit Sub
 
-        Me.ColorDialog1.FullOpen = True
+        Me.dialogColor.FullOpen = True
         ' The dialog starts from the button's current colour. Cancel leaves both the button
         ' and the chart unchanged.
-        Me.ColorDialog1.Color = Me.ButtonBackColor1.Color
+        Me.dialogColor.Color = Me.ButtonBackColor1.Color
 
-        If Me.ColorDialog1.ShowDialog = DialogResult.OK Then
+        If Me.dialogColor.ShowDialog = DialogResult.OK Then
 
-            Me.ButtonBackColor1.Color = Me.ColorDialog1.Color
+            Me.ButtonBackColor1.Color = Me.dialogColor.Color
 
             If Me.IsPointLabelSelected Then
 
@@ -253,7 +244,7 @@ Partial Public Class GraphStyleSource
 
                 If (MyPivotGraph Is Nothing) = False Then
 
-                    MyPivotGraph.CydalioGraph.PointLabel.BackColor = Me.ColorDialog1.Color
+                    MyPivotGraph.ChartLabels.DefaultLabelStyle.BackColor = Me.dialogColor.Color
 
                 End If
 
@@ -261,7 +252,7 @@ Partial Public Class GraphStyleSource
 
                 ' Me.Style reads the selected combo item again, so this writes to whichever
                 ' area is selected now.
-                Me.Style.BackColor = Me.ColorDialog1.Color
+                Me.Style.BackColor = Me.dialogColor.Color
 
             End If
 
@@ -269,18 +260,18 @@ Partial Public Class GraphStyleSource
 
     End Sub
 
-    Private Sub OnButtonBackColor2(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonBackColor2(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonBackColor2.Click
 
         Dim MyPivotGraph As Cydalio.Win.OLAP.PivotGraph
 
         If Me.Style Is Nothing Then Exit Sub
 
-        Me.ColorDialog1.FullOpen = True
-        Me.ColorDialog1.Color = Me.ButtonForeColor1.Color
+        Me.dialogColor.FullOpen = True
+        Me.dialogColor.Color = Me.ButtonBackColor2.Color
 
-        If Me.ColorDialog1.ShowDialog = DialogResult.OK Then
+        If Me.dialogColor.ShowDialog = DialogResult.OK Then
 
-            Me.ButtonForeColor1.Color = Me.ColorDialog1.Color
+            Me.ButtonBackColor2.Color = Me.dialogColor.Color
 
             If Me.IsPointLabelSelected Then
 
@@ -288,13 +279,13 @@ Partial Public Class GraphStyleSource
 
                 If (MyPivotGraph Is Nothing) = False Then
 
-                    MyPivotGraph.CydalioGraph.PointLabel.ForeColor = Me.ColorDialog1.Color
+                    MyPivotGraph.ChartLabels.DefaultLabelStyle.BackColor2 = Me.dialogColor.Color
 
                 End If
 
             Else
 
-                Me.Style.ForeColor = Me.ColorDialog1.Color
+                Me.Style.BackColor2 = Me.dialogColor.Color
 
             End If
 

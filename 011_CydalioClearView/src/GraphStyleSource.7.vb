@@ -1,3 +1,4 @@
+' Left out (README): the width handler of another style design (axis width boxes BorderWidthXAxis/YAxis/Y2Axis, mPivotGraph.AreaStyle, Graph) that no designer of this page creates; nothing wires it.
 Imports Cydalio.Win.Controls
 Imports Cydalio.Win.Controls.Editors
 Imports Cydalio.Win.OLAP
