@@ -50,4 +50,22 @@ Public Class DialogSelectFilterMembersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ALevelOpensOnTheMembersItsSearchConditionsFind()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Dim MyCube As Cube = MyServer.Databases("Sales Sample").Cubes("Sales")
+        Dim Calendar As Hierarchy = MyCube.Dimensions("[Date]").Hierarchies(0)
+        Dim YearLevel As Level = Calendar.Levels.Cast(Of Level)().Single(Function(l) l.Caption = "Year")
+        Dim Conditions As New SearchConditions From {New SearchCondition(YearLevel, SearchOperatorTypeEnum.OperatorNone, SearchConditionTypeEnum.EndsWith, "4")}
+
+        Using MyDialog As New DialogSelectFilterMembers(Calendar, ColorSchemaEnum.Blue, True)
+            MyDialog.Initialize(YearLevel, Conditions)
+            Dim Tree As TreeView = Find(Of TreeView)(MyDialog, "tvAvailableMembers")
+            Dim YearNode As TreeNode = Tree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Year")
+            Assert.Equal({"2024"}, YearNode.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        End Using
+    End Sub
+
 End Class

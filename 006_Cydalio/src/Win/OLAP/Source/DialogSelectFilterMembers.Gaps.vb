@@ -74,6 +74,28 @@ Namespace Win.OLAP.Source
             Next
         End Sub
 
+        ''' <summary>
+        ''' Lists the levels with the given level opened on the members of the cube's search for
+        ''' the conditions (DialogSearchMembersComplex's), to be picked or checked.
+        ''' </summary>
+        Public Sub Initialize(ByVal MyLevel As Level, ByVal MySearchConditions As SearchConditions)
+            Initialize(False)
+            Dim MyCube As Cube = If(mvarHierarchy Is Nothing OrElse mvarHierarchy.Dimension Is Nothing, Nothing, mvarHierarchy.Cube)
+            If MyLevel Is Nothing OrElse MyCube Is Nothing Then Exit Sub
+            For Each MyLevelNode As TreeNode In tvAvailableMembers.Nodes
+                If TypeOf MyLevelNode.Tag Is Level AndAlso CType(MyLevelNode.Tag, Level).UniqueName = MyLevel.UniqueName Then
+                    MyLevelNode.Nodes.Clear()
+                    Dim MyMembers As Members = MyCube.Members(MySearchConditions)
+                    If MyMembers IsNot Nothing Then
+                        For Each MyMember As Member In MyMembers
+                            AddExpandableNode(MyLevelNode.Nodes, MyMember.Caption, MyMember)
+                        Next
+                    End If
+                    MyLevelNode.Expand()
+                End If
+            Next
+        End Sub
+
         Private Shared Sub AddExpandableNode(ByVal MyNodes As TreeNodeCollection, ByVal MyText As String, ByVal MyTag As Object)
             Dim MyNode As TreeNode = MyNodes.Add(MyText)
             MyNode.Tag = MyTag
