@@ -171,7 +171,7 @@ Partial Public Class DataOlapReport
                     Case DataOlapReportEnum.FilterData
                         filterDialog = New DialogSelectFilterMembers(selectedHierarchy, Me.ColorSchema, True)
                         Using filterDialog
-                            filterDialog.ImageList = Me.ImageList
+                            filterDialog.ImageList16 = Me.ImageList16
                             filterDialog.MultiSelect = True
                             filterDialog.ShowDialog()
                             If filterDialog.DialogOk Then
@@ -240,7 +240,7 @@ Partial Public Class DataOlapReport
                                 If Me.DataType = DataOlapReportEnum.FilterData Then
                                     Dim filterMembers As New ParserObjects
                                     Using memberDialog As New DialogSelectFilterMembers(CType(olapLevel.Hierarchy, Hierarchy), Me.ColorSchema, True)
-                                        memberDialog.ImageList = Me.ImageList
+                                        memberDialog.ImageList16 = Me.ImageList16
                                         memberDialog.Initialize(olapLevel, conditions)
                                         memberDialog.ShowDialog()
                                         ' The outcome recorded here is the one taken when the
