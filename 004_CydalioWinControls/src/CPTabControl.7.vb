@@ -168,8 +168,8 @@ Partial Public Class CPTabControl
 
         MyBase.OnPaint(e)
 
-        ' Look values 2 to 5 go to their own painters. The standard painting below runs only for
-        ' tbaStandard.
+        ' Look values 2 to 5 go to their own painters. The standard painting below runs for
+        ' tbaStandard and for the looks after tbaNavigator, which have no painter of their own.
         Select Case CInt(mvarTabLook)
             Case 2
                 PaintForBox(e)
@@ -181,7 +181,7 @@ Partial Public Class CPTabControl
                 PaintForNavigator(e)
         End Select
 
-        If mvarTabLook <> TabLookEnum.tbaStandard Then
+        If mvarTabLook <> TabLookEnum.tbaStandard AndAlso mvarTabLook <= TabLookEnum.tbaNavigator Then
             Exit Sub
         End If
 

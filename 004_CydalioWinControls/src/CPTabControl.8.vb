@@ -42,7 +42,7 @@ Partial Public Class CPTabControl
             bSelectedPage = mypage.Selected
 
             If bSelectedPage Then
-                BrushNormal = New SolidBrush(TextColor)
+                BrushNormal = New SolidBrush(BackColor)
                 If Not BrushNormal Is Nothing Then
                     g.FillRectangle(BrushNormal, rect)
                     BrushNormal.Dispose()

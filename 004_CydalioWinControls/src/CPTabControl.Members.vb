@@ -31,6 +31,13 @@ Partial Public Class CPTabControl
     ' Lays out the tab strip, the tabs and the page area for the look and the tab position, and
     ' sizes the host panel and the pages to the page area. The navigator stacks its tabs at the
     ' bottom under the thumb, with the header on top.
+    ' The look, position and page setters and the page collection call PerformLayout; the layout
+    ' is laid out again here.
+    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+        MyBase.OnLayout(e)
+        Recalculate()
+    End Sub
+
     Protected Overrides Sub Recalculate()
         If mvarTabPages Is Nothing OrElse mvarHostPanel Is Nothing Then Exit Sub
         Dim r As Rectangle = ClientRectangle

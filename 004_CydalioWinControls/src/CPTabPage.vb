@@ -40,6 +40,7 @@ Public Class CPTabPage
 		InitializeComponent()
 		mvarTitle = PAGE_DEFAULT_TITLE
 		mvarPageVisible = True
+		mvarImageIndex = -1
 	End Sub
 
 #Region " Public properties "

@@ -9,6 +9,9 @@ Public Class TabControlTests
 
     Private Class ClickedTabControl
         Inherits CPTabControl
+        Public Sub PaintOn(ByVal MyGraphics As Graphics)
+            OnPaint(New PaintEventArgs(MyGraphics, ClientRectangle))
+        End Sub
         Public Sub PressAt(ByVal X As Integer, ByVal Y As Integer)
             OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0))
         End Sub
@@ -36,6 +39,41 @@ Public Class TabControlTests
 
         Assert.InRange(FirstX, 0, 10)
         Assert.True(SecondX > FirstX + 20, "second tab starts at " & SecondX)
+        MyTabs.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub PagesAddedToASizedControlGetTabsAlongTheBottomStrip()
+        Dim MyTabs As New ClickedTabControl()
+        Dim MyFirst As New CPTabPage()
+        Dim MySecond As New CPTabPage()
+        MyTabs.Size = New Size(300, 200)
+        MyFirst.Text = "Dimensions"
+        MySecond.Text = "Measures"
+        MyTabs.CPTabPages.Add(MyFirst)
+        MyTabs.CPTabPages.Add(MySecond)
+
+        For X As Integer = 0 To 299
+            MyTabs.PressAt(X, 190)
+            If MySecond.Selected Then Exit For
+        Next
+
+        Assert.True(MySecond.Selected, "no tab of the second page on the strip")
+        MyTabs.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub OutlookTabsOfPagesWithoutAnImagePaint()
+        Dim MyTabs As New ClickedTabControl()
+        Dim MyPage As New CPTabPage()
+        MyPage.Text = "Dimensions"
+        MyTabs.CPTabPages.Add(MyPage)
+        MyTabs.TabLook = TabLookEnum.tbaOutlookBar
+        MyTabs.Size = New Size(200, 300)
+
+        Using MyBitmap As New Bitmap(200, 300), MyGraphics As Graphics = Graphics.FromImage(MyBitmap)
+            MyTabs.PaintOn(MyGraphics)
+        End Using
         MyTabs.Dispose()
     End Sub
 
