@@ -30,7 +30,7 @@ Partial Public Class PowerSQLEditor
 
         InitializeComponent()
 
-        Call InitializeControls()
+        Call InitialiseControls()
 
         mvarCaller = MyCaller
 
@@ -41,27 +41,26 @@ Partial Public Class PowerSQLEditor
 
         mvarIsNew = False
 
-        Me.EnableOleValidation = True
 
-        ' Needs mvarCaller assigned above and a caller with a non-null ParentForm.
-        Me.VisualStyle = mvarCaller.ParentForm.VisualStyle
+        ' Needs mvarCaller assigned above.
+        Me.VisualStyle = GetVisualStyle(mvarCaller.ColorSchema)
 
         Call InitialiseRibbon()
 
         ' DragOver and DragDrop below are raised only while AllowDrop is True.
-        Me.ActiveTextArea.ActiveTextAreaControl.TextArea.AllowDrop = True
+        Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
 
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.DragOver, AddressOf OnMdxEditorDragOver
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, AddressOf OnMdxEditorDragOver
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
 
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.MouseUp, AddressOf OnActiveTextAreaMouseUp
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.MouseDown, AddressOf OnActiveTextAreaMouseDown
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.KeyUp, AddressOf OnActiveTextAreaKeyUp
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.KeyDown, AddressOf OnActiveTextAreaKeyDown
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseUp, AddressOf OnActiveTextAreaMouseUp
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseDown, AddressOf OnActiveTextAreaMouseDown
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyUp, AddressOf OnActiveTextAreaKeyUp
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, AddressOf OnActiveTextAreaKeyDown
 
-        Me.ActiveTextArea.Text = MySQLTable.SqlString
+        Me.MdxEditor.Text = MySQLTable.CommandText
 
-        Call ConfigureSqlEditor()
+        Call InitialiseSQLEditor()
 
     End Sub
 
@@ -76,7 +75,7 @@ Partial Public Class PowerSQLEditor
 
         InitializeComponent()
 
-        Call InitializeControls()
+        Call InitialiseControls()
 
         mvarCaller = MyCaller
 
@@ -85,27 +84,26 @@ Partial Public Class PowerSQLEditor
         ' The query path is the only one that sets this flag to True.
         mvarIsNew = True
 
-        Me.EnableOleValidation = True
 
-        Me.VisualStyle = mvarCaller.ParentForm.VisualStyle
+        Me.VisualStyle = GetVisualStyle(mvarCaller.ColorSchema)
 
         Call InitialiseRibbon()
 
-        Me.ActiveTextArea.ActiveTextAreaControl.TextArea.AllowDrop = True
+        Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
 
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.DragOver, AddressOf OnMdxEditorDragOver
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, AddressOf OnMdxEditorDragOver
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragDrop, AddressOf OnMdxEditorDragDrop
 
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.MouseUp, AddressOf OnActiveTextAreaMouseUp
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.MouseDown, AddressOf OnActiveTextAreaMouseDown
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.KeyUp, AddressOf OnActiveTextAreaKeyUp
-        AddHandler Me.ActiveTextArea.ActiveTextAreaControl.TextArea.KeyDown, AddressOf OnActiveTextAreaKeyDown
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseUp, AddressOf OnActiveTextAreaMouseUp
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.MouseDown, AddressOf OnActiveTextAreaMouseDown
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyUp, AddressOf OnActiveTextAreaKeyUp
+        AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, AddressOf OnActiveTextAreaKeyDown
 
-        Me.ActiveTextArea.Text = MySqlQuery.SelectSql
+        Me.MdxEditor.Text = MySqlQuery.OrginalSql
 
         mvarSqlQuery = MySqlQuery
 
-        Call ConfigureSqlEditor()
+        Call InitialiseSQLEditor()
 
     End Sub
 

@@ -42,40 +42,6 @@ Partial Public Class PowerSQLEditor
     AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, AddressOf OnActiveTextAreaKeyDown
     Me.InitialiseSQLEditor()
   End Sub
-  Public Sub InitialiseControls()
-    Try
-      Dim MyAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly
-      Dim MyStream As IO.Stream = MyAssembly.GetManifestResourceStream("PowerPanels24.ico")
-      Dim MyIcon As System.Drawing.Icon
-
-      ' GetManifestResourceStream returns Nothing for a missing resource, so the constructor
-      ' throws and the form keeps its default icon.
-      MyIcon = New System.Drawing.Icon(MyStream)
-      If Not MyIcon Is Nothing Then Me.Icon = MyIcon
-    Catch ex As Exception
-    End Try
-    ' Captions are in their own Try so an icon failure does not skip them. A failure partway
-    ' leaves the remaining captions at their designer values.
-    Try
-      Me.MBNew.LabelText = PowerSQLEditorRes.MBNew
-      Me.MBOpen.LabelText = PowerSQLEditorRes.MBOpen
-      Me.ME_New.Tooltip = PowerSQLEditorRes.ME_New
-      Me.ME_Open.Tooltip = PowerSQLEditorRes.ME_Open
-      Me.ME_Save.Tooltip = PowerSQLEditorRes.ME_Save
-      Me.ME_Close.Tooltip = PowerSQLEditorRes.ME_Close
-      Me.ME_Help.Tooltip = PowerSQLEditorRes.ME_Help
-      Me.ME_Clipboard.Tooltip = PowerSQLEditorRes.MBCopy & "/" & PowerSQLEditorRes.MBPaste
-      Me.MBSave.LabelText = PowerSQLEditorRes.MBSave
-      Me.MBClose.LabelText = PowerSQLEditorRes.MBClose
-      Me.MBPrint.LabelText = PowerSQLEditorRes.MBPrint
-      Me.MBCut.LabelText = PowerSQLEditorRes.MBCut
-      Me.MBSundry.LabelText = PowerSQLEditorRes.MBSundry
-      Me.MBCopy.LabelText = PowerSQLEditorRes.MBCopy
-      Me.MBPaste.LabelText = PowerSQLEditorRes.MBPaste
-      Me.MBAbout.LabelText = PowerSQLEditorRes.MBAbout
-    Catch ex As Exception
-    End Try
-  End Sub
   Public Sub InitialiseSQLEditor()
     ' The menu is cleared before the early returns so that no buttons from a previous data source
     ' survive.
@@ -83,14 +49,14 @@ Partial Public Class PowerSQLEditor
     If Me.mvarDataSource Is Nothing Then
       Return
     End If
-    If Me.mvarDataSource.DBServers.IsEmpty Then
+    If String.IsNullOrEmpty(Me.mvarDataSource.ConnectionString) Then
       Return
     End If
     ' Any failure here is swallowed, which can leave the menu partly filled and the object
     ' explorer missing.
     Try
 
-      Dim MyDBServer As Global.PowerPanels.DBServers.DBServer = Me.mvarDataSource.DBServers.GetServer(Global.PowerPanels.DBServers.ServerEnum.SQLServer)
+      Dim MyDBServer As Global.PowerPanels.DBServers.DBServer = Global.PowerPanels.DBServers.DBServer.GetServer(Me.mvarDataSource.ConnectionString, Global.PowerPanels.DBServers.ServerEnum.SqlServer)
 
       If Not MyDBServer Is Nothing Then
         If MyDBServer.DBDatabases.Count > 0 Then
@@ -106,7 +72,7 @@ Partial Public Class PowerSQLEditor
             RB = New CVRibbonButton(CurrentDBDatabase.Name)
             RB.Tag = CurrentDBDatabase
             AddHandler RB.Click, AddressOf OnRBSelectedDB
-            Me.FileMenu.Items.Add(RB)
+            Me.RSBSelectedDB.Items.Add(RB)
             ' An explicitly chosen database takes priority; the data source's default database
             ' name is matched only while none is chosen. Both comparisons ignore case.
             If Not Me.mvarDBDatabase Is Nothing Then
@@ -115,20 +81,20 @@ Partial Public Class PowerSQLEditor
                 ' Long names are cut to 20 characters plus "...", so a 25-character name shows as
                 ' 23 characters. The full object is kept in Tag.
                 If ItemName.Length > 20 Then
-                  Me.FileMenu.Text = ItemName.Substring(0, System.Math.Min(20, ItemName.Length)) & "..."
+                  Me.RSBSelectedDB.Text = ItemName.Substring(0, System.Math.Min(20, ItemName.Length)) & "..."
                 Else
-                  Me.FileMenu.Text = CurrentDBDatabase.Name
+                  Me.RSBSelectedDB.Text = CurrentDBDatabase.Name
                 End If
-                Me.FileMenu.Tag = CurrentDBDatabase
+                Me.RSBSelectedDB.Tag = CurrentDBDatabase
               End If
             ElseIf CurrentDBDatabase.Name.ToUpper.Equals(Me.mvarDataSource.DatabaseName.ToUpper) Then
               DefaultName = CurrentDBDatabase.Name
               If DefaultName.Length > 20 Then
-                Me.FileMenu.Text = DefaultName.Substring(0, System.Math.Min(20, DefaultName.Length)) & "..."
+                Me.RSBSelectedDB.Text = DefaultName.Substring(0, System.Math.Min(20, DefaultName.Length)) & "..."
               Else
-                Me.FileMenu.Text = CurrentDBDatabase.Name
+                Me.RSBSelectedDB.Text = CurrentDBDatabase.Name
               End If
-              Me.FileMenu.Tag = CurrentDBDatabase
+              Me.RSBSelectedDB.Tag = CurrentDBDatabase
             End If
           Next
         End If
@@ -139,7 +105,7 @@ Partial Public Class PowerSQLEditor
         Me.mvarSQLDBObjectsSource.Dock = DockStyle.Fill
         Me.mvarSQLDBObjectsSource.SQLTableEvents = Me
         Me.mvarSQLDBObjectsSource.DBServer = MyDBServer
-        Me.ISP_3RightContainer.Controls.Add(Me.mvarSQLDBObjectsSource)
+        Me.PanelDimensions.Controls.Add(Me.mvarSQLDBObjectsSource)
 
         Me.InitialiseExplorers()
       End If
@@ -189,34 +155,34 @@ Partial Public Class PowerSQLEditor
     End Get
   End Property
   Public Sub SetPanelProgress(Optional MyText As String = "", Optional MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
-    Me.lbMessage.Text = MyText
+    Me.SBPanelStatus.Text = MyText
     If MySetProgressBar Then
       ' An empty message resets the bar to 0. Any other message shows it half full as a busy sign.
-      If Me.lbMessage.Text = "" Then
-        Me.pbProgress.Value = 0
+      If Me.SBPanelStatus.Text = "" Then
+        Me.SBProgressBar.Value = 0
       Else
-        Me.pbProgress.Value = 50
+        Me.SBProgressBar.Value = 50
       End If
     Else
-      Me.pbProgress.Value = 0
+      Me.SBProgressBar.Value = 0
     End If
     ' Refresh repaints the status bar at once, so the new text is visible before the caller
     ' continues.
-    Me.C1StatusBar.Refresh()
+    Me.CVStatusBar.Refresh()
   End Sub
   Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
     Dim MyDBDatabase As Global.PowerPanels.DBServers.DBDatabase
 
-    Me.lbServer.Text = "(Server)"
-    Me.lbDatabase.Text = "(Database)"
-    Me.lbServer.ToolTip = String.Empty
-    Me.lbDatabase.ToolTip = String.Empty
+    Me.SBPanelServer.Text = "(Server)"
+    Me.SBPanelDatabase.Text = "(Database)"
+    Me.SBPanelServer.ToolTip = String.Empty
+    Me.SBPanelDatabase.ToolTip = String.Empty
     ' The tag is read only when its runtime type's immediate base type is DBDatabase; otherwise
     ' the "(Server)" and "(Database)" placeholders stay.
-    If Not Me.FileMenu.Tag Is Nothing AndAlso Me.FileMenu.Tag.GetType.BaseType Is GetType(Global.PowerPanels.DBServers.DBDatabase) Then
-      MyDBDatabase = CType(Me.FileMenu.Tag, Global.PowerPanels.DBServers.DBDatabase)
-      Me.lbServer.Text = MyDBDatabase.DBServer.Name
-      Me.lbDatabase.Text = MyDBDatabase.Name
+    If Not Me.RSBSelectedDB.Tag Is Nothing AndAlso Me.RSBSelectedDB.Tag.GetType.BaseType Is GetType(Global.PowerPanels.DBServers.DBDatabase) Then
+      MyDBDatabase = CType(Me.RSBSelectedDB.Tag, Global.PowerPanels.DBServers.DBDatabase)
+      Me.SBPanelServer.Text = MyDBDatabase.Server.Name
+      Me.SBPanelDatabase.Text = MyDBDatabase.Name
     End If
   End Sub
   Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers

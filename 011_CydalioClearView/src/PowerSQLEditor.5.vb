@@ -48,35 +48,6 @@ Partial Public Class PowerSQLEditor
 
 #Region "Custom Events"
 
-    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
-        Dim myDataObject As IDataObject
-        Try
-            'Edit
-            RBSelectAll.Enabled = (Me.txtSQLCommand.Text.Length > 0)
-            RBClear.Enabled = (Me.txtSQLCommand.Text.Length > 0)
-            ' Paste starts off so that it stays disabled if reading the clipboard below throws
-            ' and the catch swallows the error.
-            RBPaste.Enabled = False
-            RBUndo.Enabled = Me.txtSQLCommand.Document.UndoRedo.CanUndo
-            RBRedo.Enabled = Me.txtSQLCommand.Document.UndoRedo.CanRedo
-
-            'Command
-            RBExecute.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboServer.Text.Length > 0)
-            ' Only the selected text runs, so with nothing selected the run buttons stay
-            ' disabled even when the editor holds a query.
-            RBExecuteToTable.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboTable.Text.Length > 0)
-            RBAppendToTable.Enabled = (Me.txtSQLCommand.SelectedText.Length > 0 AndAlso Me.RBComboTable.Text.Length > 0)
-            ' Parse and Excel copy Execute's state, so these lines must stay after
-            ' RBExecute.Enabled is set.
-            RBParse.Enabled = Me.RBExecute.Enabled
-            RBExecuteToExcel.Enabled = Me.RBExecute.Enabled
-
-            myDataObject = Clipboard.GetDataObject()
-            RBPaste.Enabled = myDataObject.GetDataPresent(DataFormats.Text)
-        Catch ex As Exception
-
-        End Try
-    End Sub
 
     Public Sub SetCursor(ByVal MyCursor As System.Windows.Forms.Cursor) Implements IStatusBar.SetCursor
         Me.Cursor = MyCursor
@@ -105,12 +76,10 @@ Partial Public Class PowerSQLEditor
             If mvarSqlTable Is Nothing Then
                 ' The table is created once, on first access. DataSource must already be set,
                 ' because its Name is read here.
-                mvarSqlTable = New Cydalio.Win.OLAP.SQLTable(Me.DataSource, Me.ErrFile, Me.DataSource.Name)
-                mvarSqlTable.Initialise()
-                mvarSqlTable.ImageList = Me.ImageList
-                mvarSqlTable.VisualStyle = Me.ColorSchema.VisualStyle
-                mvarSqlTable.Parent = Me.pnlSQLTable
-                Me.pnlSQLTable.Controls.Add(mvarSqlTable)
+                mvarSqlTable = New Cydalio.Win.OLAP.SQLTable(Me.DataSource, Me.MdxEditor.Text, Me.DataSource.DatabaseName)
+                mvarSqlTable.ColorSchema = Me.ColorSchema
+                mvarSqlTable.Parent = Me.SPResults
+                Me.SPResults.Controls.Add(mvarSqlTable)
             End If
             Return mvarSqlTable
         End Get
@@ -182,11 +151,11 @@ Partial Public Class PowerSQLEditor
         ' plus "...", 23 in all. The full database stays in Tag.
         myIsValid = (myItemText.Length > 20)
         If (myIsValid) Then
-            Me.RBDropDownDatabase.Text = myItemText.Substring(0, System.Math.Min(20, myItemText.Length)) & "..."
+            Me.RSBSelectedDB.Text = myItemText.Substring(0, System.Math.Min(20, myItemText.Length)) & "..."
         Else
-            Me.RBDropDownDatabase.Text = myDatabase.Name
+            Me.RSBSelectedDB.Text = myDatabase.Name
         End If
-        Me.RBDropDownDatabase.Tag = myDatabase
+        Me.RSBSelectedDB.Tag = myDatabase
         ' Refresh the button states now that the target database has changed.
         Me.InitialiseRibbon()
     End Sub
@@ -194,15 +163,15 @@ Partial Public Class PowerSQLEditor
     Private Sub Execute()
         Dim mySqlCommand As String, myDatabase As DBDatabase
 
-        If Me.RBDropDownDatabase.Tag Is Nothing Then Return
-        If Me.RBDropDownDatabase.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
-        mySqlCommand = Me.txtSQLCommand.SelectedText
+        If Me.RSBSelectedDB.Tag Is Nothing Then Return
+        If Me.RSBSelectedDB.Tag.GetType.BaseType IsNot GetType(DBDatabase) Then Return
+        mySqlCommand = Me.MdxEditor.ActiveTextAreaControl.SelectionManager.SelectedText
         If String.IsNullOrEmpty(mySqlCommand) Then Return
-        myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
+        myDatabase = CType(Me.RSBSelectedDB.Tag, DBDatabase)
         Try
             ' This runs on the calling thread. Any exception from Exec ends in the catch below
             ' with no message to the user.
-            myDatabase.Exec(mySqlCommand)
+            myDatabase.ExecuteAsReader(mySqlCommand)
         Catch ex As Exception
 
         End Try
@@ -217,7 +186,7 @@ Partial Public Class PowerSQLEditor
     Public ReadOnly Property SQLCommand As String
         Get
             ' This is empty when nothing is selected, even if the editor holds text.
-            Return Me.txtSQLCommand.SelectedText
+            Return Me.MdxEditor.ActiveTextAreaControl.SelectionManager.SelectedText
         End Get
     End Property
 
@@ -227,9 +196,9 @@ Partial Public Class PowerSQLEditor
             Dim myOutput As String, myDatabase As DBDatabase, myIsValid As Boolean
             ' An empty string means no database has been chosen, or the tag failed the
             ' base-type rule.
-            myIsValid = (Me.RBDropDownDatabase.Tag IsNot Nothing AndAlso Me.RBDropDownDatabase.Tag.GetType.BaseType Is GetType(DBDatabase))
+            myIsValid = (Me.RSBSelectedDB.Tag IsNot Nothing AndAlso Me.RSBSelectedDB.Tag.GetType.BaseType Is GetType(DBDatabase))
             If (myIsValid) Then
-                myDatabase = CType(Me.RBDropDownDatabase.Tag, DBDatabase)
+                myDatabase = CType(Me.RSBSelectedDB.Tag, DBDatabase)
                 myOutput = myDatabase.Name
             Else
                 myOutput = String.Empty
@@ -246,12 +215,12 @@ Partial Public Class PowerSQLEditor
 
     Public ReadOnly Property DBDatabase As Global.PowerPanels.DBServers.DBDatabase
         Get
-            Dim myDatabase As PowerPanels.DBServers.DBDatabase, myIsValid As Boolean
+            Dim myDatabase As Global.PowerPanels.DBServers.DBDatabase, myIsValid As Boolean
             ' This returns Nothing under the same conditions in which DatabaseName returns an
             ' empty string.
-            myIsValid = (Me.RBDropDownDatabase.Tag IsNot Nothing AndAlso Me.RBDropDownDatabase.Tag.GetType.BaseType Is GetType(PowerPanels.DBServers.DBDatabase))
+            myIsValid = (Me.RSBSelectedDB.Tag IsNot Nothing AndAlso Me.RSBSelectedDB.Tag.GetType.BaseType Is GetType(Global.PowerPanels.DBServers.DBDatabase))
             If (myIsValid) Then
-                myDatabase = CType(Me.RBDropDownDatabase.Tag, PowerPanels.DBServers.DBDatabase)
+                myDatabase = CType(Me.RSBSelectedDB.Tag, Global.PowerPanels.DBServers.DBDatabase)
             Else
                 myDatabase = Nothing
             End If

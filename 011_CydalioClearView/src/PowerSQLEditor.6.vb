@@ -63,23 +63,23 @@ Partial Public Class PowerSQLEditor
     ''' Control state is refreshed after each mouse or key release in the editor.
     ''' </summary>
     Private Sub OnActiveTextAreaMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        UpdateControls()
+        InitialiseRibbon()
     End Sub
 
     Private Sub OnActiveTextAreaMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     End Sub
 
     Private Sub OnActiveTextAreaKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        UpdateControls()
+        InitialiseRibbon()
     End Sub
 
     Private Sub OnActiveTextAreaKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
     End Sub
 
-    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
         ' Whitespace-only text counts as empty.
-        If String.IsNullOrEmpty(Trim(TextBoxSQL.Text)) Then
+        If String.IsNullOrEmpty(Trim(MdxEditor.Text)) Then
             MessageBox.Show("SQL Editor cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
@@ -104,7 +104,7 @@ Partial Public Class PowerSQLEditor
 
     End Sub
 
-    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         mvarDialogOk = False
         Me.Close()
     End Sub
@@ -121,7 +121,7 @@ Partial Public Class PowerSQLEditor
 
         Select Case buttonId
             Case Keys.Enter
-                If Me.wb.IsBusy Then
+                If Me.ButtonOK.Enabled Then
                     Me.OnButtonOkClick(Nothing, EventArgs.Empty)
                 End If
 
