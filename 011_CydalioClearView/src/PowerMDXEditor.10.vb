@@ -17,13 +17,13 @@ Partial Public Class PowerMDXEditor
     ''' Accepts only text that builds pivot data with at least one measure and non-empty columns
     ''' and rows expressions; on any failure it shows a message and the dialog stays open.
     ''' </summary>
-    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
         Dim mvarPivotData As PivotData
         Dim mvarResult As Boolean
         Dim mvarIsEmpty As Boolean
 
         ' Trim makes whitespace-only text count as empty, so no PivotData is built for it.
-        mvarIsEmpty = String.IsNullOrEmpty(Trim(Me.PMDXEditor1.DocumentText))
+        mvarIsEmpty = String.IsNullOrEmpty(Trim(Me.MdxEditor.Text))
         If mvarIsEmpty Then
             MessageBox.Show(My.Resources.NoMDXMessage, "PowerPanels",
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -31,7 +31,7 @@ Partial Public Class PowerMDXEditor
         End If
 
         mvarPivotData = New PivotData(Me.Cube,
-                                      Me.PMDXEditor1.DocumentText, False)
+                                      Me.MdxEditor.Text, False)
 
         mvarResult = False
         ' All three parts are required; a query with measures but no row or column axis is
@@ -57,7 +57,7 @@ Partial Public Class PowerMDXEditor
     End Sub
 
     Private Sub OnButtonCancelClick(ByVal MySender As Object,
-                                    ByVal e As EventArgs)
+                                    ByVal e As EventArgs) Handles ButtonCancel.Click
         Me.mvarDialogOk = False
 
         Me.Close()
@@ -155,42 +155,42 @@ Partial Public Class PowerMDXEditor
     ''' otherwise. Update repaints the bar at once, before the caller's work continues.
     ''' </summary>
     Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
-        Me.StatusBarPanelStatus.Text = MyText
+        Me.SBPanelStatus.Text = MyText
 
         If MySetProgressBar Then
-            If Me.StatusBarPanelStatus.Text = "" Then
-                Me.ProgressBar1.Value = 0
+            If Me.SBPanelStatus.Text = "" Then
+                Me.SBProgressBar.Value = 0
             Else
-                Me.ProgressBar1.Value = 50
+                Me.SBProgressBar.Value = 50
             End If
         Else
-            Me.ProgressBar1.Value = 0
+            Me.SBProgressBar.Value = 0
         End If
 
-        Me.C1StatusBar1.Update()
+        Me.CVStatusBar.Update()
     End Sub
 
     Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
         ' The placeholders are written first, so when no cube is set the panels do not keep
         ' the previous names.
-        Me.StatusBarPanelServer.Text = "(" & My.Resources.NoServer & ")"
-        Me.StatusBarPanelDatabase.Text = "(" & My.Resources.NoDatabase & ")"
-        Me.StatusBarPanelCube.Text = "(" & My.Resources.NoCube & ")"
+        Me.SBPanelServer.Text = "(" & My.Resources.NoServer & ")"
+        Me.SBPanelDatabase.Text = "(" & My.Resources.NoDatabase & ")"
+        Me.SBPanelCube.Text = "(" & My.Resources.NoCube & ")"
 
-        Me.StatusBarPanelServer.ToolTipText = String.Empty
-        Me.StatusBarPanelDatabase.ToolTipText = String.Empty
-        Me.StatusBarPanelCube.ToolTipText = String.Empty
+        Me.SBPanelServer.ToolTip = String.Empty
+        Me.SBPanelDatabase.ToolTip = String.Empty
+        Me.SBPanelCube.ToolTip = String.Empty
 
-        If Me.StatusBarPanelCube.SmallImage Is Nothing Then
-            Me.StatusBarPanelCube.SmallImage = Me.ImageList16.Images(34)
+        If Me.SBPanelCube.SmallImage Is Nothing Then
+            Me.SBPanelCube.SmallImage = Me.ImageList16.Images(34)
         End If
 
-        ' Both CurrentPowerCube and its AnalysisCube must be set before the real names replace
+        ' The cube must be set before the real names replace
         ' the placeholders.
-        If Me.CurrentPowerCube IsNot Nothing AndAlso Me.CurrentPowerCube.AnalysisCube IsNot Nothing Then
-            Me.StatusBarPanelServer.Text = Me.CurrentPowerCube.AnalysisCube.ServerName.ToProper()
-            Me.StatusBarPanelDatabase.Text = Me.CurrentPowerCube.AnalysisCube.Database.ToString()
-            Me.StatusBarPanelCube.Text = Me.CurrentPowerCube.AnalysisCube.ToString()
+        If Me.Cube IsNot Nothing Then
+            Me.SBPanelServer.Text = Me.Cube.Server.Name
+            Me.SBPanelDatabase.Text = Me.Cube.Database.Name
+            Me.SBPanelCube.Text = Me.Cube.Name
         End If
     End Sub
 
@@ -200,43 +200,6 @@ Partial Public Class PowerMDXEditor
 #End Region
 
 #Region " Initialise Ribbon "
-    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
-        Dim mvarData As IDataObject
-
-        Try
-            Me.PMDXMenuCut.Enabled = (Me.PMDXEditor1.SelectedText.Length > 0)
-
-            Me.PMDXMenuCopy.Enabled = (Me.PMDXEditor1.SelectedText.Length > 0)
-
-            ' Paste starts disabled, so it stays disabled if the clipboard read further down
-            ' throws and the exception is swallowed.
-            Me.PMDXMenuPaste.Enabled = False
-
-            Me.PMDXMenuUndo.Enabled = Me.PMDXEditor1.Document.UndoRedo.CanUndo
-
-            Me.PMDXMenuRedo.Enabled = Me.PMDXEditor1.Document.UndoRedo.CanRedo
-
-            ' Whitespace-only search or replace text does not enable these commands. Replace
-            ' depends on ReplaceString, while Find and FindNext depend on FindString.
-            Me.PMDXMenuReplace.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.ReplaceString.Trim().Length > 0)
-
-            Me.PMDXMenuFind.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.FindString.Trim().Length > 0)
-
-            Me.PMDXMenuFindNext.Enabled = (Me.PMDXEditor1.DocumentText.Length > 0 AndAlso Me.FindString.Trim().Length > 0)
-
-            ' These two copy Replace's state, so they must be set after it.
-            Me.PMDXMenuReplaceNext.Enabled = Me.PMDXMenuReplace.Enabled
-
-            Me.PMDXMenuReplaceAll.Enabled = Me.PMDXMenuReplace.Enabled
-
-            mvarData = Clipboard.GetDataObject()
-
-            Me.PMDXMenuPaste.Enabled = mvarData.GetDataPresent(DataFormats.Text)
-
-        Catch ex As Exception
-
-        End Try
-    End Sub
 
 #End Region
 
@@ -255,7 +218,7 @@ Partial Public Class PowerMDXEditor
     ''' Enter accepts only while the OK command is enabled. The handlers get Nothing as sender,
     ''' so they must not use it.
     ''' </summary>
-    Private Sub OnME_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub OnME_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         Dim mvarKey As Keys
         Dim mvarIsReturn As Boolean
         Dim mvarIsOther As Boolean
@@ -264,7 +227,7 @@ Partial Public Class PowerMDXEditor
         mvarIsReturn = (mvarKey = Keys.Return)
 
         If mvarIsReturn Then
-            mvarIsOther = Not Me.PMDXMenuOk.Enabled
+            mvarIsOther = Not Me.ButtonOK.Enabled
             If mvarIsOther Then
                 Return
             End If

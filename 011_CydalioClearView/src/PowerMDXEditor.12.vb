@@ -46,37 +46,6 @@ Partial Public Class PowerMDXEditor
 #Region "Item Search and Replace"
 
 
-    Private Sub RNMGoto_ValueChanged(ByVal MySender As Object, ByVal e As EventArgs)
-        Dim currLine, lineNumb As Integer
-        Dim iStart, iLen As Integer
-
-        If mvarFirstPass Then Exit Sub
-
-        Try
-            'Set line to go to
-            lineNumb = CInt(txtGotoLine.Text)
-            currLine = 0
-
-            If lineNumb >= 0 AndAlso lineNumb <= CurrentTextBox.Lines.Count Then
-                iStart = CurrentTextBox.Lines(lineNumb - 1).Offset
-                iLen = CurrentTextBox.Lines(lineNumb - 1).Length
-                CurrentTextBox.ActiveTextAreaControl.Caret.Line = lineNumb - 1
-
-                ' An empty line has length 0. Widening it to 1 makes the selection span one
-                ' character, so the target line is still marked.
-                If iLen = 0 Then
-                    iLen = iLen + 1
-                End If
-
-                ' set it as current
-                SelectText(CurrentTextBox, iStart, iLen)
-                CurrentTextBox.ScrollTo(lineNumb - 1)
-            End If
-
-        Catch ex As Exception
-        End Try
-
-    End Sub
 
     Private Sub txtFind_TextChanged(sender As Object, e As EventArgs)
         If mvarFirstPass Then Exit Sub

@@ -51,9 +51,9 @@ Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
             Me.mvarParserBuilder = DirectCast(MySource.ParserBuilder, OlapParser.ParserBuilder)
         End If
 
-        AddHandler Me.SmartPanel.HeaderClick, AddressOf OnSmartPanelHeaderClick
-        AddHandler Me.SmartPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
-        AddHandler Me.SmartPanel.BusyClick, AddressOf OnSmartPanelBusyClick
+        AddHandler Me.SPTable.HeaderClick, AddressOf OnSmartPanelHeaderClick
+        AddHandler Me.SPTable.ErrorClick, AddressOf OnSmartPanelErrorClick
+        AddHandler Me.SPTable.BusyClick, AddressOf OnSmartPanelBusyClick
 
         ' InitializeMe runs before FirstPass is set, so during it FirstPass is still False.
         Me.InitializeMe()
@@ -72,9 +72,9 @@ Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
 
         Me.mvarDataSource = MySource
 
-        AddHandler Me.SmartPanel.HeaderClick, AddressOf OnSmartPanelHeaderClick
-        AddHandler Me.SmartPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
-        AddHandler Me.SmartPanel.BusyClick, AddressOf OnSmartPanelBusyClick
+        AddHandler Me.SPTable.HeaderClick, AddressOf OnSmartPanelHeaderClick
+        AddHandler Me.SPTable.ErrorClick, AddressOf OnSmartPanelErrorClick
+        AddHandler Me.SPTable.BusyClick, AddressOf OnSmartPanelBusyClick
 
         Me.InitializeMe()
 

@@ -81,10 +81,10 @@ Partial Public Class PowerMDXEditor
             Case PivotTableEvents.ExecutionError
                 If MyData IsNot Nothing Then
                     Dim myError As ApplicationError = TryCast(MyData, ApplicationError)
-                    If myError IsNot Nothing AndAlso Not String.IsNullOrEmpty(myError.Message) Then
+                    If myError IsNot Nothing AndAlso Not String.IsNullOrEmpty(myError.Description) Then
                         ' The message box is modal, so the progress reset below runs only
                         ' after the user closes it.
-                        MessageBox.Show(myError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                        MessageBox.Show(myError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     End If
                 End If
                 SetPanelProgress(ProcessingLabel, False)

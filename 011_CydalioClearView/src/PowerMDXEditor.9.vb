@@ -1,3 +1,4 @@
+' Left out (README): the Execute menu handler of another MDX editor design (CReader, PivotData.ExecuteMDX) that nothing wires.
 Imports Cydalio.Win.Controls.CSharp
 Imports C1.Win.C1Ribbon
 Imports Cydalio.Common.Constants

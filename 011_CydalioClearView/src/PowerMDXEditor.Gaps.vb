@@ -1,0 +1,65 @@
+' PowerMDXEditor: members its own code uses and no file of the first commit holds (issue 12).
+
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerMDXEditor
+
+    ' The status text SetPanelProgress shows while the table works: none.
+    Private ReadOnly Property ProcessingLabel() As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    ' The cube objects, functions and templates dock on the left (called by the constructors).
+    Private Sub ShowToolWindow(ByVal MyShow As Boolean)
+        Me.CommandDockLeft.Visible = MyShow
+    End Sub
+
+    ' The editor opens on the table's MDX, with the status bar and ribbon set (called by the constructors).
+    Private Sub InitializeMe()
+        If mvarPivotData IsNot Nothing Then Me.MdxEditor.Text = mvarPivotData.CurrentMdx
+        Me.SetStatusBarMenus()
+        Me.InitialiseRibbon()
+    End Sub
+
+    ' The results table: the one the editor was opened on, else one made on the data source (008's AdomdPivotTable), with the editor's colour schema and styles.
+    Public Overridable ReadOnly Property PivotTable() As PivotTable Implements IPivotTableEvents.PivotTable
+        Get
+            If mvarPivotTable Is Nothing AndAlso mvarDataSource IsNot Nothing Then
+                If mvarPivotData IsNot Nothing Then
+                    mvarPivotTable = AdomdPivotTable.CreateInstance(mvarDataSource, mvarPivotData)
+                Else
+                    mvarPivotTable = AdomdPivotTable.CreateInstance(mvarDataSource, New Cydalio.OlapParser.ParserBuilder(mvarDataSource.Cube))
+                End If
+                If mvarPivotTable IsNot Nothing Then
+                    mvarPivotTable.ColorSchema = Me.ColorSchema
+                    If mvarPivotStyles IsNot Nothing AndAlso mvarPivotStyles.Count > 0 Then
+                        mvarPivotTable.PivotStyles.Clear()
+                        For Each MyStyle As PivotStyle In mvarPivotStyles
+                            mvarPivotTable.PivotStyles.Add(MyStyle.Clone())
+                        Next
+                    End If
+                End If
+            End If
+            Return mvarPivotTable
+        End Get
+    End Property
+
+    ' The ribbon follows the editor: cut/copy with a selection, undo/redo as the text allows, paste while the clipboard holds text,
+    ' find and replace while there is text and something to look for.
+    Public Sub InitialiseRibbon() Implements IStatusBar.InitialiseRibbon
+        Dim MyTextArea As ICSharpCode.TextEditor.TextArea = Me.MdxEditor.ActiveTextAreaControl.TextArea
+        Dim MyHasSelection As Boolean = MyTextArea.SelectionManager.SelectedText.Length > 0
+        RBCut.Enabled = MyHasSelection
+        RBCopy.Enabled = MyHasSelection
+        RBUndo.Enabled = MyTextArea.CanUndo
+        RBRedo.Enabled = MyTextArea.CanRedo
+        RBPaste.Enabled = Clipboard.ContainsText()
+        RBFind.Enabled = Me.MdxEditor.Text.Length > 0 AndAlso Not String.IsNullOrEmpty(mvarFindString)
+        RBReplace.Enabled = Me.MdxEditor.Text.Length > 0 AndAlso Not String.IsNullOrEmpty(mvarReplaceString)
+        RBReplaceAll.Enabled = RBReplace.Enabled
+    End Sub
+
+End Class
