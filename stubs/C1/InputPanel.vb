@@ -720,6 +720,23 @@ Namespace C1.Win.C1InputPanel
                 End If
             End Set
         End Property
+        ' The hosted control's size: it fills the host, so this is the host's size.
+        Public Property ControlWidth As Integer
+            Get
+                Return Width
+            End Get
+            Set(value As Integer)
+                Width = value
+            End Set
+        End Property
+        Public Property ControlHeight As Integer
+            Get
+                Return Height
+            End Get
+            Set(value As Integer)
+                Height = value
+            End Set
+        End Property
     End Class
 
     ''' <summary>The input panel: lays its items out left to right, starting a new row after each break.</summary>
