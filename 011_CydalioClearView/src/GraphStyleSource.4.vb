@@ -45,7 +45,7 @@ Partial Public Class GraphStyleSource
                 ' SelectedIndex is taken from the enum's numeric value, so the combo items
                 ' must be in the enum's order. A value out of range throws, the Catch swallows
                 ' it, and the fields after it keep their old values.
-                Me.CboHorizontal.SelectedIndex = CInt(MyPivotGraph.ChartLabels.DefaultLabelStyle.Alignment)
+                Me.CboHorizontal.SelectedIndex = CInt(MyPivotGraph.ChartLabels.DefaultLabelStyle.HorizontalAlignment)
                 Me.cboRotation.Text = MyPivotGraph.ChartLabels.DefaultLabelStyle.Rotation.ToString()
 
             Else
