@@ -110,7 +110,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
         ' A cancelled dialog or an unrecognised tag ends the handler here without opening a query.
         If Not BooleanValue Then Return
 
-        NewOlapQuery(DataSource)
+        CreateOlapQuery(DataSource)
 
     End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class SolutionSource : Inherits System.Windows.Forms.TreeView : I
 
         ' There is no Nothing check before this call, so NewOlapEditor receives Nothing after a
         ' cancelled dialog or an unrecognised tag.
-        NewOlapEditor(DataSource)
+        CreateOlapEditor(DataSource)
 
     End Sub
 #End Region

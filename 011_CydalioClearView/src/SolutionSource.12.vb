@@ -45,7 +45,7 @@ Partial Public Class SolutionSource
         ' Check MetaData Type
         If oMenuItem.Tag.GetType() IsNot GetType(SolutionFile) Then Exit Sub
 
-        If Not CType(Me.Client, ISolutionClientObjects).IsSolutionFileOpened(CType(oMenuItem.Tag, SolutionFile)) Then
+        If Not CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(oMenuItem.Tag, SolutionFile)) Then
             Execute(CType(oMenuItem.Tag, SolutionFile))
         End If
 
@@ -250,10 +250,10 @@ Partial Public Class SolutionSource
                                 oTreeNode.SelectedImageIndex = 36
                                 oTreeNode.Tag = newFile
 
-                                ' When HasDummyNode reports a placeholder, all children are
+                                ' When IsDummyNode reports a placeholder, all children are
                                 ' cleared first, so the placeholder does not stay beside the real
                                 ' file.
-                                If HasDummyNode(mvarSelectedNode) Then
+                                If IsDummyNode(mvarSelectedNode) Then
                                     mvarSelectedNode.Nodes.Clear()
                                 End If
 

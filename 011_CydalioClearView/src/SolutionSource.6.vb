@@ -189,11 +189,11 @@ Partial Public Class SolutionSource
         sSolutionPath = ""
 
         ' Add existing solution using browse dialog
-        Using dlgOpen As New DialogOpenSolution(Me.Caller.Form)
+        Using dlgOpen As New DialogOpenSolution(Me.Caller.ColorSchema)
             dlgOpen.ShowDialog()
 
             If dlgOpen.DialogOk Then
-                sSolutionPath = dlgOpen.Path
+                sSolutionPath = dlgOpen.ItemLocation
             End If
         End Using
 
@@ -248,7 +248,7 @@ Partial Public Class SolutionSource
             End If
 
             ' The tree is refreshed only after registration succeeds.
-            Me.RefreshSolutions()
+            Me.InitialiseSolutions()
 
         Else
             SolutionFolderError = New ApplicationError(ErrorTypeEnum.DatabaseError _

@@ -61,7 +61,7 @@ Partial Public Class SolutionSource
             End If
         End If
 
-        newSolution = CType(SolutionClient.CreateSolution(Location, True), Solution)
+        newSolution = CType(Cydalio.Solutions.Solution.CreateInstance(Me.SolutionClient, Location, True), Solution)
         errorInfo = Nothing
 
         exist = newSolution.IsValid
@@ -191,7 +191,7 @@ Partial Public Class SolutionSource
             Try
                 formScanDataSource.ShowDialog(Me)
 
-                result = (formScanDataSource.Cancel)
+                result = (Not formScanDataSource.DialogOk)
 
             Finally
                 result = (Not formScanDataSource Is Nothing)
@@ -310,7 +310,7 @@ Partial Public Class SolutionSource
             Try
                 changeDataSource.ShowDialog(Me)
 
-                result = (changeDataSource.Cancel = True)
+                result = (Not changeDataSource.DialogOk)
             Finally
                 result = (Not changeDataSource Is Nothing)
                 If (result = True) Then
@@ -333,7 +333,7 @@ Partial Public Class SolutionSource
 
         Try
             formChangeDataSource.ShowDialog(Me)
-            result = (formChangeDataSource.Cancel = True)
+            result = (Not formChangeDataSource.DialogOk)
         Finally
             result = (Not formChangeDataSource Is Nothing)
             If (result = True) Then

@@ -45,12 +45,12 @@ Partial Public Class SolutionSource
 
         If objfld Is Nothing Then Exit Sub
 
-        ' A folder is only created for a solution that has a file name.
-        If String.IsNullOrEmpty(objsol.FileName) Then Exit Sub
+        ' A folder is only created for a solution that has a location.
+        If String.IsNullOrEmpty(objsol.DisplayLocation) Then Exit Sub
 
         objnew = Nothing
 
-        Using objfrm As New DialogFolder(Me.FindForm, objfld.DisplayLocation)
+        Using objfrm As New DialogFolder(Me.ColorSchema, objfld.DisplayLocation)
 
             objfrm.ShowDialog(Me)
 
@@ -58,15 +58,14 @@ Partial Public Class SolutionSource
 
             If blnres = True Then
 
-                objnew = New SolutionFolder(objsol, objfld, objfrm.Name)
+                objnew = New SolutionFolder(objsol, objfld, objfrm.ItemLocation)
 
             End If
 
         End Using
 
-        ' Save runs only after a confirmed dialog. If saving fails, neither the folder collection
-        ' nor the tree changes.
-        blnres = Not objnew Is Nothing AndAlso objnew.Save()
+        ' Only a confirmed dialog whose folder is valid changes the folder collection and the tree.
+        blnres = Not objnew Is Nothing AndAlso objnew.IsValid
 
         If blnres = True Then
 
@@ -156,13 +155,9 @@ Partial Public Class SolutionSource
 
             Case mvarSelectedNode.Tag.GetType Is GetType(Solution)
 
-                objnew = CType(mvarSelectedNode.Tag, Solution).NewDataSource()
-
-                If objnew Is Nothing Then Exit Sub
-
                 blnadd = False
 
-                Using objdlg As New DialogCubeConnection(objnew, Me.Caller.ImageList16, Me.Caller.ColorSchema)
+                Using objdlg As New DialogCubeConnection(CType(mvarSelectedNode.Tag, Solution).DataSourceClient, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objdlg.ShowDialog(Me)
 
@@ -231,13 +226,9 @@ Partial Public Class SolutionSource
 
             Case mvarSelectedNode.Tag.GetType Is GetType(Solution)
 
-                objnew = CType(mvarSelectedNode.Tag, Solution).NewDataSource()
-
-                If objnew Is Nothing Then Exit Sub
-
                 blnadd = False
 
-                Using objsrv As New Win.Connection.FormSQLConnection(objnew, Me.Caller.ImageList16, Me.Caller.ColorSchema)
+                Using objsrv As New Win.Connection.FormSQLConnection(CType(mvarSelectedNode.Tag, Solution).DataSourceClient, Me.Caller.ImageList16, Me.Caller.ColorSchema)
 
                     objsrv.ShowDialog(Me)
 

@@ -1,3 +1,5 @@
+Imports Cydalio.Solutions
+
 Partial Public Class SolutionSource
 
     ''' <summary>
@@ -27,5 +29,17 @@ Partial Public Class SolutionSource
     Private Sub LoadChildNodes(ByVal MyNode As TreeNode)
         AddFolders(MyNode)
         AddFiles(MyNode)
+    End Sub
+
+    Private Const strNewSQLEditor As String = "New SQL Editor"
+
+    ''' <summary>
+    ''' A solution's node carries the solution and a placeholder child, so the context menu knows it and expanding
+    ''' it loads its folders and files (SolutionSource_BeforeExpand).
+    ''' </summary>
+    Private Sub SetupSolutionObjectHandler(ByVal MySolution As Solution, ByVal MyNode As TreeNode)
+        MyNode.Tag = MySolution
+        MyNode.ImageIndex = 23
+        MyNode.Nodes.Add(New TreeNode("_node_Dummy_"))
     End Sub
 End Class

@@ -52,9 +52,8 @@ Partial Public Class SolutionSource
     ''' <remarks></remarks>
     Friend Sub InitialiseControlState()
 
-        ' This replaces the font set in the constructor with the one from the control
-        ' settings.
-        Me.Font = CControlSettings(Me).Font
+        ' This replaces the font set in the constructor with the caller's (the main window's).
+        Me.Font = CType(Me.Caller, Control).Font
 
         ' The client is created here, not in the constructor. InitialiseSolutions reads
         ' mvarSolutionClient.SolutionList, so it fails with a null reference if it runs before
