@@ -417,9 +417,9 @@ Partial Public Class CPHeader
         Dim MyRectangle As Rectangle
         Dim MyBrush As Drawing2D.LinearGradientBrush
 
-        ' SHT_None takes the plain back colour painter. Any type not listed in the Select below
-        ' paints nothing.
-        If (Me.SuperHeaderType <> SuperHeaderTypeEnum.SHT_None) Then
+        ' SHT_None and the designers' types after SHT_Office2 take the plain back colour painter.
+        ' Any other type not listed in the Select below paints nothing.
+        If (Me.SuperHeaderType <> SuperHeaderTypeEnum.SHT_None AndAlso Me.SuperHeaderType <= SuperHeaderTypeEnum.SHT_Office2) Then
 
             MyRectangle = Me.mvarDrawBounds
             If (Me.mvarDrawBounds.Width = 0) Then MyRectangle.Width += 1

@@ -76,7 +76,7 @@ Public Enum SuperHeaderTypeEnum
     SHT_Olive
     SHT_OfficeXP
     SHT_Office2
-    ' The header types 011's designers (and 006's DialogIsolateMembersMore) name; the ones with no case of their own draw no header.
+    ' The header types 011's designers (and 006's DialogIsolateMembersMore) name; they draw as the plain header (back colour, border, image and text).
     [Default]
     Gradient
     Office2007

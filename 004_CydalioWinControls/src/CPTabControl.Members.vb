@@ -38,6 +38,14 @@ Partial Public Class CPTabControl
         Recalculate()
     End Sub
 
+    ' The designers add their pages to Controls; a page added there becomes one of the control's
+    ' pages, which hosts it on the page area.
+    Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
+        MyBase.OnControlAdded(e)
+        Dim MyPage As CPTabPage = TryCast(e.Control, CPTabPage)
+        If MyPage IsNot Nothing AndAlso Not mvarTabPages.Contains(MyPage) Then mvarTabPages.Add(MyPage)
+    End Sub
+
     Protected Overrides Sub Recalculate()
         If mvarTabPages Is Nothing OrElse mvarHostPanel Is Nothing Then Exit Sub
         Dim r As Rectangle = ClientRectangle

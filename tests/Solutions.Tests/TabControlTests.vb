@@ -43,7 +43,7 @@ Public Class TabControlTests
     End Sub
 
     <Fact>
-    Public Sub PagesAddedToASizedControlGetTabsAlongTheBottomStrip()
+    Public Sub PagesAddedToASizedControlOrItsControlsGetTabsAlongTheBottomStrip()
         Dim MyTabs As New ClickedTabControl()
         Dim MyFirst As New CPTabPage()
         Dim MySecond As New CPTabPage()
@@ -51,7 +51,8 @@ Public Class TabControlTests
         MyFirst.Text = "Dimensions"
         MySecond.Text = "Measures"
         MyTabs.CPTabPages.Add(MyFirst)
-        MyTabs.CPTabPages.Add(MySecond)
+        ' A designer adds its pages to Controls.
+        MyTabs.Controls.Add(MySecond)
 
         For X As Integer = 0 To 299
             MyTabs.PressAt(X, 190)
