@@ -72,7 +72,7 @@ Partial Public Class SolutionSource
       ' type. All of them end without a message.
       If myDataSource Is Nothing Then Exit Sub
 
-      panel = CType(CurrentSolutionObjectClient.CreatePanel, IPowerPanel)
+      panel = Me.Caller
       If panel Is Nothing Then Exit Sub
 
       query = String.Empty
@@ -83,11 +83,9 @@ Partial Public Class SolutionSource
       dataSourceEditor = New PowerSQLEditor(panel, myDataSource)
       Try
          'set SQL text
-         dataSourceEditor.Initialize()
          dataSourceEditor.ShowDialog(Me)
          If dataSourceEditor.DialogOk Then
-            query = dataSourceEditor.QueryText
-            help = dataSourceEditor.QueryHelp
+            query = dataSourceEditor.MdxEditor.Text
          End If
       Finally
          If Not dataSourceEditor Is Nothing Then dataSourceEditor.Dispose()

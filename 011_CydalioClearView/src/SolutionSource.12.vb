@@ -198,7 +198,7 @@ Partial Public Class SolutionSource
                         End If
 
                         ' This runs only after the copy is created and registered.
-                        MenuRibbonToolsReports()
+                        CType(Me.Caller, IStatusBar).InitialiseRibbon()
                     End If
                 End If
 

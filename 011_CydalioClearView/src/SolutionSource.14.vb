@@ -193,11 +193,11 @@ Partial Public Class SolutionSource
             Return Nothing
         End If
 
-        If OlapCube.Members Is Nothing Then
+        If OlapCube.Dimensions Is Nothing Then
             Return Nothing
         End If
 
-        If OlapCube.Members.Count <= 0 Then
+        If OlapCube.Dimensions.Count <= 0 Then
             Return Nothing
         End If
 
@@ -213,7 +213,6 @@ Partial Public Class SolutionSource
         ' query.
         PowerMDXDesigner = New PowerMDXDesigner(CurrentPowerPanel, DataSource)
         Try
-            PowerMDXDesigner.Initialise()
             PowerMDXDesigner.ShowDialog(Me)
 
             If PowerMDXDesigner.DialogOk Then

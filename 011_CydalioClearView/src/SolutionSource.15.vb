@@ -93,17 +93,12 @@ Partial Public Class SolutionSource
         txtQuery = String.Empty
 
         Using mdxEditor As New PowerMDXEditor(panel, solutionDS)
-            ' Gives the MDX editor a way to save through OnSaveObject; the DAX editor below
-            ' gets no such delegate.
-            mdxEditor.SaveObject = New SaveObject(AddressOf Me.OnSaveObject)
-            mdxEditor.Initialize()
-
             mdxEditor.ShowDialog(Me)
 
             ' The query is read before the editor is disposed; a cancelled editor leaves it
             ' empty.
             If mdxEditor.DialogOk Then
-                txtQuery = mdxEditor.MDXQuery
+                txtQuery = mdxEditor.MdxCommand
             End If
         End Using
 
@@ -178,13 +173,12 @@ Partial Public Class SolutionSource
 
         If cube.Cube.Count <= 0 Then Return Nothing
 
-        ' The query is read from MDXQuery here as well.
+        ' The query is the DAX editor's DAXCommand.
         Using mdxEditor As New PowerDAXEditor(panel, solutionDS)
-            mdxEditor.Initialize()
             mdxEditor.ShowDialog(Me)
 
             If mdxEditor.DialogOk Then
-                txtQuery = mdxEditor.MDXQuery
+                txtQuery = mdxEditor.DAXCommand
             End If
         End Using
 

@@ -58,11 +58,9 @@ Partial Public Class SolutionSource
         Dim text As String = String.Empty
         Dim caption As String = String.Empty
         Using editor As New PowerSQLEditor(panel, dataSource)
-            editor.Initialize()
             editor.ShowDialog(Me)
             If editor.DialogOk Then
-                text = editor.SQLText
-                caption = editor.Caption
+                text = editor.MdxEditor.Text
             End If
         End Using
 
@@ -122,9 +120,8 @@ Partial Public Class SolutionSource
         If panel Is Nothing Then Return Nothing
 
         Dim data As RSData = Nothing
-        Dim owner As IPowerPanel = CType(Me.FormClient, IPowerPanel)
+        Dim owner As IPowerPanel = Me.Caller
         Using f As New DialogDesignRankAnalysis(owner, dataSource)
-            f.Initialize()
             f.ShowDialog(Me)
             If f.DialogOk Then
                 data = CType(f.RSData, RSData)

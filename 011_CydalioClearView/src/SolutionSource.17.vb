@@ -138,13 +138,9 @@ Partial Public Class SolutionSource
 
         MyEditor = New PowerMDXEditor(MyPowerPanel, MyDataSource)
         Try
-            ' Only the MDX editor gets the save callback here; the DAX editor below does not.
-            MyEditor.SaveObject = AddressOf Me.OnSaveObject
-            MyEditor.InitMDX()
-
             MyEditor.ShowDialog(Me)
             If MyEditor.DialogOk Then
-                MySQL = MyEditor.SQL
+                MySQL = MyEditor.MdxCommand
             End If
         Finally
             ' The editor is disposed before the report is built, so its SQL has to be copied into
@@ -153,7 +149,7 @@ Partial Public Class SolutionSource
         End Try
 
         ' MySQL stays empty when the editor is cancelled, so a cancelled edit runs nothing.
-        If Not SQLText.IsNullOrEmpty(MySQL) Then
+        If Not String.IsNullOrEmpty(MySQL) Then
 
             MyPivotData = New PivotData(MyCube, MySQL, False)
             Call MyPivotData.Init(MyDataSource)

@@ -24,7 +24,7 @@ Partial Public Class SolutionSource
         End If
         ' This conversion may yield Nothing. A source with no cube, or a cube with no
         ' dimensions, returns before any dialog opens.
-        MyCube = MyDataSource
+        MyCube = MyDataSource.Cube
         If MyCube Is Nothing Then
             Return
         End If
@@ -35,15 +35,14 @@ Partial Public Class SolutionSource
             Return
         End If
         MySegmentation = Nothing
-        ' Result is read inside the Using block, before the dialog is disposed. If the dialog
+        ' SAData is read inside the Using block, before the dialog is disposed. If the dialog
         ' is cancelled, MySegmentation stays Nothing and the method ends without running
         ' anything.
-        Using MyDialog As New Win.Source.Segmentation.PowerSegmentation(PowerPanel, MyDataSource)
-            MyDialog.Initialize()
+        Using MyDialog As New PowerSegmentation(PowerPanel, MyDataSource)
             MyDialog.ShowDialog(Me)
-            If MyDialog.IsAccepted Then
-                ' DirectCast lets Nothing through but throws if Result holds another type.
-                MySegmentation = DirectCast(MyDialog.Result, BIAnalysis.Segmentation.SAData)
+            If MyDialog.DialogOk Then
+                ' DirectCast lets Nothing through but throws if SAData holds another type.
+                MySegmentation = DirectCast(MyDialog.SAData, BIAnalysis.Segmentation.SAData)
             End If
         End Using
 
@@ -126,7 +125,7 @@ Partial Public Class SolutionSource
         If PowerPanel Is Nothing Then
             Return
         End If
-        MyCube = MyDataSource
+        MyCube = MyDataSource.Cube
         If MyCube Is Nothing Then
             Return
         End If
@@ -138,11 +137,10 @@ Partial Public Class SolutionSource
         End If
         MyRankAnalysis = Nothing
         DesignPanel = Me.Caller
-        Using MyDialog As New Win.Design.DialogDesignRankAnalysis(DesignPanel, MyDataSource)
-            MyDialog.Initialize()
+        Using MyDialog As New DialogDesignRankAnalysis(DesignPanel, MyDataSource)
             MyDialog.ShowDialog(Me)
-            If MyDialog.IsAccepted Then
-                MyRankAnalysis = DirectCast(MyDialog.Result, BIAnalysis.RankStability.RSData)
+            If MyDialog.DialogOk Then
+                MyRankAnalysis = DirectCast(MyDialog.RSData, BIAnalysis.RankStability.RSData)
             End If
         End Using
         If MyRankAnalysis Is Nothing Then
@@ -169,7 +167,7 @@ Partial Public Class SolutionSource
         If PowerPanel Is Nothing Then
             Return
         End If
-        MyCube = MyDataSource
+        MyCube = MyDataSource.Cube
         If MyCube Is Nothing Then
             Return
         End If
@@ -180,12 +178,11 @@ Partial Public Class SolutionSource
             Return
         End If
         Parser = Nothing
-        Using MyDialog As New Win.Design.PowerMDXDesigner(PowerPanel, MyDataSource)
-            MyDialog.Initialize()
+        Using MyDialog As New PowerMDXDesigner(PowerPanel, MyDataSource)
             MyDialog.ShowDialog(Me)
-            If MyDialog.IsAccepted Then
+            If MyDialog.DialogOk Then
                 ' A cancelled designer leaves Parser as Nothing.
-                Parser = DirectCast(MyDialog.Result, OlapParser.ParserBuilder)
+                Parser = DirectCast(MyDialog.ParserBuilder, OlapParser.ParserBuilder)
             End If
         End Using
 

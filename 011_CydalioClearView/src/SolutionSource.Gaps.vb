@@ -42,4 +42,23 @@ Partial Public Class SolutionSource
         MyNode.ImageIndex = 23
         MyNode.Nodes.Add(New TreeNode("_node_Dummy_"))
     End Sub
+
+    ''' <summary>
+    ''' The explorer works licensed for any edition but the free one (the window's licence, ILicense).
+    ''' </summary>
+    Private ReadOnly Property IsLicensed() As Boolean
+        Get
+            Return Me.License <> Cydalio.Common.Constants.LicenseEnum.None
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The top-level node that shows the solution, Nothing when the tree does not show it.
+    ''' </summary>
+    Private Function FindSolutionNode(ByVal MySolution As Solution) As TreeNode
+        For Each MyNode As TreeNode In Me.Nodes
+            If MyNode.Tag Is MySolution Then Return MyNode
+        Next
+        Return Nothing
+    End Function
 End Class

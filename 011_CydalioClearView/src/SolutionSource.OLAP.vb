@@ -91,7 +91,7 @@ Partial Public Class SolutionSource
             Return Nothing
         End If
 
-        Dim powerPanel As IPowerPanel = GetPowerPanel()
+        Dim powerPanel As IPowerPanel = Me.Caller
         If powerPanel Is Nothing Then
             Return Nothing
         End If
@@ -100,11 +100,10 @@ Partial Public Class SolutionSource
 
         Dim segmentation As New PowerSegmentation(powerPanel, selectedSource)
         Try
-            segmentation.Initialize()
             segmentation.ShowDialog(Me)
 
             If segmentation.DialogOk Then
-                segmentationData = segmentation.SegmentationData
+                segmentationData = segmentation.SAData
             End If
 
         Finally
@@ -188,14 +187,14 @@ Partial Public Class SolutionSource
             ' The tree is refreshed only when a connection was confirmed, and before the new
             ' source is added.
             If oneDataSourceConnected Then
-                Me.RefreshNodes()
+                Me.InitialiseSolutions()
             End If
 
             If newDataSource Is Nothing Then
                 Exit Sub
             End If
 
-            Me.AddNode(newDataSource)
+            Me.CreateOlapQuery(newDataSource)
 
         Else
 
@@ -245,7 +244,7 @@ Partial Public Class SolutionSource
                 Exit Sub
             End If
 
-            Me.AddNode(newDataSource)
+            Me.CreateOlapQuery(newDataSource)
 
         End If
 
