@@ -132,7 +132,7 @@ Partial Public Class SolutionSource
 
         ' The chosen source is set on the result after the designer closes, so the returned
         ' definition always carries it.
-        data.DataSource = dataSource
+        data = data.Clone(dataSource)
         r = data
 
         Return r

@@ -146,7 +146,7 @@ Partial Public Class SolutionSource
         If MyRankAnalysis Is Nothing Then
             Return
         End If
-        MyRankAnalysis.DataSource = MyDataSource
+        MyRankAnalysis = MyRankAnalysis.Clone(MyDataSource)
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
