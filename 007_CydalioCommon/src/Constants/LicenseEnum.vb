@@ -23,6 +23,8 @@ Namespace Constants
         Evaluation = Trial
         ''' <summary>The edition a control reports when it sits on no form that supplies a licence (011 DataRankAnalysis).</summary>
         Academic = 12
+        ''' <summary>What 006 DAXFunctionSource reports on no form that supplies a licence: no licence (None), as its sibling PivotFunctionSource reports.</summary>
+        LicensedLive = None
     End Enum
 
 End Namespace
