@@ -21,8 +21,8 @@ Namespace Constants
         None = 0
         Free_Edition = None
         Evaluation = Trial
-        ''' <summary>The edition a control reports when it sits on no form that supplies a licence (011 DataRankAnalysis).</summary>
-        Academic = 12
+        ''' <summary>What 011 DataRankAnalysis reports on no form that supplies a licence: no licence (None), so no check for an edition passes.</summary>
+        Academic = None
         ''' <summary>What 006 DAXFunctionSource reports on no form that supplies a licence: no licence (None), as its sibling PivotFunctionSource reports.</summary>
         LicensedLive = None
     End Enum
