@@ -55,6 +55,8 @@ Public Class CPTabPage
 			If Not mvarTitle.Equals(Value) Then
 				OldValue = mvarTitle
 				mvarTitle = Value
+				' The tab shows the title; the tab control measures and draws the page's Text.
+				Me.Text = Value
 				OnPropertyChanged(TabPagePropertyEnum.Title, OldValue)
 			End If
 		End Set

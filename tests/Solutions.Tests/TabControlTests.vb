@@ -78,4 +78,26 @@ Public Class TabControlTests
         MyTabs.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub APageTitleIsTheCaptionItsTabIsSizedFor()
+        Dim MyTabs As New ClickedTabControl()
+        Dim MyFirst As New CPTabPage()
+        Dim MySecond As New CPTabPage()
+        MyFirst.Title = "Highlighting"
+        MySecond.Title = "Databars"
+        MyTabs.PositionTop = True
+        MyTabs.CPTabPages.Add(MyFirst)
+        MyTabs.CPTabPages.Add(MySecond)
+        MyTabs.Size = New Size(300, 200)
+
+        Dim SecondX As Integer = -1
+        For X As Integer = 0 To 299
+            MyTabs.PressAt(X, 5)
+            If MySecond.Selected Then SecondX = X : Exit For
+        Next
+
+        Assert.True(SecondX > 40, "second tab starts at " & SecondX)
+        MyTabs.Dispose()
+    End Sub
+
 End Class
