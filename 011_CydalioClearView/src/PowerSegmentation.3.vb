@@ -18,18 +18,13 @@ ILocalization, ILicense, IImageList, IColorSchema
         mvarFirstPass = True
         Me.InitialiseExplorers()
         mvarCaller = MyCaller
-        ' This must follow the assignment of mvarCaller, because the repository data source is
-        ' read through the caller.
-        Me.RepositoryDataSource = mvarCaller.PowerRepository.DataSource
         Me.KeyPreview = True
         mvarDataSource = MyDataSource
         mvarCube = CType(MyDataSource.Cube, Cube)
         ' The parser builder takes the cube, so mvarCube has to be assigned first.
         mvarParserBuilder = New OlapParser.ParserBuilder(mvarCube)
-        ' Save, Save As and Export start disabled; this constructor never enables them.
-        Me.rbnSave.Enabled = False
-        Me.rbnSaveAs.Enabled = False
-        Me.rbnExport.Enabled = False
+        ' Save starts disabled; this constructor never enables it.
+        Me.MenuSave.Enabled = False
         Me.SetStatusBarMenus()
         mvarFirstPass = False
     End Sub
@@ -72,11 +67,8 @@ ILocalization, ILicense, IImageList, IColorSchema
 
     Public ReadOnly Property RowData As DataRankAnalysis
         Get
-            ' Created once and bound to QPRSource at that moment; a later change to QPRSource does
-            ' not reach this existing instance. MeasureData and FilterData follow the same rule.
             If mvarRowData Is Nothing Then
                 mvarRowData = New DataRankAnalysis(Me, DataRankAnalyisEnum.RowData)
-                mvarRowData.OlapReport = Me.QPRSource
             End If
             Return mvarRowData
 
@@ -86,7 +78,6 @@ ILocalization, ILicense, IImageList, IColorSchema
         Get
             If mvarMeasureData Is Nothing Then
                 mvarMeasureData = New DataRankAnalysis(Me, DataRankAnalyisEnum.MeasureData)
-                mvarMeasureData.OlapReport = Me.QPRSource
             End If
             Return mvarMeasureData
         End Get
@@ -95,47 +86,11 @@ ILocalization, ILicense, IImageList, IColorSchema
         Get
             If mvarFilterData Is Nothing Then
                 mvarFilterData = New DataRankAnalysis(Me, DataRankAnalyisEnum.FilterData)
-                mvarFilterData.OlapReport = Me.QPRSource
             End If
             Return mvarFilterData
         End Get
     End Property
 
-    Public ReadOnly Property SegmentationControl As BIAnalysis.Segmentation.SegmentationControl Implements ISegmentationControlEvents.SegmentationControl
-        Get
-
-            ' Built once on first access and then reused; this needs Caller to be set already,
-            ' because its PowerRepository is read here.
-            If Me.mvarSegmentationControl Is Nothing Then
-                Me.mvarSegmentationControl = New BIAnalysis.Segmentation.SegmentationControl(Me.ColorSchema, Me.RepositoryDataSource)
-                Me.mvarSegmentationControl.FullDepartmentEnabled = Me.StaffPerspective
-                Me.mvarSegmentationControl.Repository = Me.Caller.PowerRepository
-                Me.mvarSegmentationControl.FullProductEnabled = Me.GoodsPerspective
-                ' InitializeLayout runs after the department, product and repository settings are
-                ' assigned and before the control is added to the panel.
-                Me.mvarSegmentationControl.InitializeLayout()
-                Me.mvarSegmentationControl.HostPanel = Me.pnlSegmentation
-                Me.pnlSegmentation.Controls.Add(Me.mvarSegmentationControl)
-                Me.pnlSegmentation.ColorSchema = Me.ColorSchema
-                Me.tbnNodesAsSegments.Checked = False
-                Me.tbnNodesAsCustomers.Checked = False
-                Me.tbnNodesAsSales.Checked = False
-                ' Exactly one node-size button ends up checked when NodeSizeGlobal is Segments,
-                ' Customers or Sales; any other value leaves all three unchecked.
-                Select Case Me.mvarSegmentationControl.NodeSizeGlobal
-                    Case Is = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Segments
-                        Me.tbnNodesAsSegments.Checked = True
-                    Case Is = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Customers
-                        Me.tbnNodesAsCustomers.Checked = True
-                    Case Is = Cydalio.BIAnalysis.Segmentation.SANodeSizeEnum.Sales
-                        Me.tbnNodesAsSales.Checked = True
-                End Select
-            End If
-
-            Return Me.mvarSegmentationControl
-        End Get
-
-    End Property
 
     Public ReadOnly Property PivotTable As Win.OLAP.PivotTable
         Get
@@ -155,25 +110,21 @@ ILocalization, ILicense, IImageList, IColorSchema
         ' The three lists are cleared before the selections are re-read, so repeated calls rebuild
         ' them from the current selections only.
         Me.mvarSAData.MemberData.Clear()
-        Me.mvarSAData.Measures.Clear()
-        Me.mvarSAData.Filters.Clear()
+        Me.mvarSAData.MeasureData.Clear()
+        Me.mvarSAData.FilterData.Clear()
         Me.RowData.UpdateSelections()
         Me.MeasureData.UpdateSelections()
         Me.FilterData.UpdateSelections()
         Dim Result As Boolean = False
-        ' Run, Preview and OK need at least one row and at least one measure; filters are
+        ' Run and OK need at least one row and at least one measure; filters are
         ' optional, so an empty filter list never disables them.
-        Result = Me.RowData.Selections.Count > 0
-        Result = Result AndAlso Me.MeasureData.Selections.Count > 0
-        Me.rbnRun.Enabled = Result
-        Me.rbnPreview.Enabled = Result
-        Me.rbnOk.Enabled = Result
-        Me.mvarSAData.AddRows(Me.RowData.Selections)
-        Me.mvarSAData.AddMeasures(Me.MeasureData.Selections)
-        Me.mvarSAData.AddFilters(Me.FilterData.Selections)
-        ' Name and type are trimmed, so text made only of spaces is stored as an empty string.
-        Me.mvarSAData.SetName(Trim(Me.txtName.Text))
-        Me.mvarSAData.SetType(Trim(Me.txtType.Text))
+        Result = Me.RowData.ParserObjects.Count > 0
+        Result = Result AndAlso Me.MeasureData.ParserObjects.Count > 0
+        Me.MenuExecute.Enabled = Result
+        Me.ButtonOK.Enabled = Result
+        Me.mvarSAData.MemberData.AddRange(Me.RowData.ParserObjects)
+        Me.mvarSAData.MeasureData.AddRange(Me.MeasureData.ParserObjects)
+        Me.mvarSAData.FilterData.AddRange(Me.FilterData.ParserObjects)
     End Sub
 
 End Class

@@ -35,9 +35,8 @@ Partial Public Class PowerSegmentation
 		Dim MyFunction As Cydalio.OlapParser.ParserFunction
 
 		MyFunction = Nothing
-		MyDialog = New Cydalio.Win.OLAP.Source.FormFunctions(Me.pCube, Me.ParserBuilder, Nothing, MyFunctionName, "", "")
+		MyDialog = New Cydalio.Win.OLAP.Source.FormFunctions(Me.Cube, Me.ColorSchema, Nothing, MyFunctionName, "", "")
 		Using MyDialog
-			MyDialog.SetLocalization(Me.Localization)
 			MyDialog.ShowDialog(Me)
 			If MyDialog.DialogOk Then
 				MyFunction = MyDialog.ParserFunction
@@ -59,9 +58,8 @@ Partial Public Class PowerSegmentation
 
 		MyFunction = Nothing
 		' Opens the dialog on the given function. The result is Nothing unless the user confirms.
-		myDialog = New Cydalio.Win.OLAP.Source.FormFunctions(Me.pCube, MyParserFunction, Me.ParserBuilder)
+		myDialog = New Cydalio.Win.OLAP.Source.FormFunctions(Me.Cube, MyParserFunction, Me.ColorSchema)
 		Using myDialog
-			myDialog.SetLocalization(Me.Localization)
 			myDialog.ShowDialog(Me)
 			If myDialog.DialogOk Then
 				MyFunction = myDialog.ParserFunction
@@ -101,7 +99,7 @@ Partial Public Class PowerSegmentation
 #Region "  |  Events  |"
 
 
-	Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+	Protected Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
 		' The form is hidden rather than closed, so the caller can still read the result
 		' afterwards.
@@ -110,7 +108,7 @@ Partial Public Class PowerSegmentation
 
 	End Sub
 
-	Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+	Protected Sub OnButtonCancelClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
 
 		Me.Hide()
 		Me.mvarDialogOk = False

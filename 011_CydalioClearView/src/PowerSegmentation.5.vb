@@ -20,13 +20,13 @@ Partial Public Class PowerSegmentation
         ' Enter acts like clicking OK only while OK is enabled; Escape and F1 always run their
         ' handlers, which get Nothing as sender.
         If (MyKey = Keys.Enter) Then
-            If btnCreateFileOK.Enabled Then
-                btnCreateFileOK_Click(Nothing, EventArgs.Empty)
+            If ButtonOK.Enabled Then
+                OnButtonOkClick(Nothing, EventArgs.Empty)
             End If
         ElseIf (MyKey = Keys.Escape) Then
-            btnCreateFileCancel_Click(Nothing, EventArgs.Empty)
+            OnButtonCancelClick(Nothing, EventArgs.Empty)
         ElseIf (MyKey = Keys.F1) Then
-            btnCreateFileHelp_Click(Nothing, EventArgs.Empty)
+            OnButtonHelpClick(Nothing, EventArgs.Empty)
         End If
     End Sub
 End Class

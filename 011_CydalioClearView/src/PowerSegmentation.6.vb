@@ -1,3 +1,4 @@
+' Left out (README): the ribbon handlers of another segmentation editor (SegmentationDimensions/Measures/Filters lists, MenuClearDimensions..., SegmentationControl.Clear/Execute(SegmentationQuery), saving through DataSource.Folder and a report model of ServerName/DatabaseName/PanelFile) that nothing wires.
 Imports C1.Win.C1Ribbon
 Imports Cydalio.BIAnalysis.Segmentation
 Imports Cydalio.Common

@@ -19,25 +19,25 @@ Partial Public Class PowerSegmentation
         Dim ShowProgressBar As Boolean
         Dim NoMessage As Boolean
 
-        Me.StatusStripMessages.Text = MyText
+        Me.SBPanelStatus.Text = MyText
 
         ShowProgressBar = MySetProgressBar
         If ShowProgressBar Then
             ' This tests the label text just assigned. A message gives 50, and an empty message or
             ' a False flag gives 0. With no arguments, the message and the bar are both cleared.
-            NoMessage = (Me.StatusStripMessages.Text = "")
+            NoMessage = (Me.SBPanelStatus.Text = "")
             If NoMessage Then
-                Me.PNLProgress.Value = 0
+                Me.SBProgressBar.Value = 0
             Else
-                Me.PNLProgress.Value = 50
+                Me.SBProgressBar.Value = 50
             End If
         Else
-            Me.PNLProgress.Value = 0
+            Me.SBProgressBar.Value = 0
         End If
 
         ' Refresh repaints at once, so the message shows even if the caller keeps the UI thread
         ' busy before returning.
-        Me.StatusStripMain.Refresh()
+        Me.CVSTatusBar.Refresh()
 
     End Sub
 
@@ -45,27 +45,27 @@ Partial Public Class PowerSegmentation
 
         Dim DataAvailable As Boolean
 
-        Me.LSServer.Text = "(Server)"
-        Me.LSDatabase.Text = "(Database)"
-        Me.LSCube.Text = "(Cube)"
+        Me.SBPanelServer.Text = "(Server)"
+        Me.SBPanelDatabase.Text = "(Database)"
+        Me.SBPanelCube.Text = "(Cube)"
 
-        Me.LSServer.ToolTipText = String.Empty
-        Me.LSDatabase.ToolTipText = String.Empty
-        Me.LSCube.ToolTipText = String.Empty
+        Me.SBPanelServer.ToolTip = String.Empty
+        Me.SBPanelDatabase.ToolTip = String.Empty
+        Me.SBPanelCube.ToolTip = String.Empty
 
         ' The cube icon is set only when none is present yet, so an image already set is kept.
-        DataAvailable = Me.LSCube.Image Is Nothing
+        DataAvailable = Me.SBPanelCube.SmallImage Is Nothing
         If DataAvailable Then
-            Me.LSCube.Image = Me.ImageList.Images(34)
+            Me.SBPanelCube.SmallImage = Me.ImageList16.Images(34)
         End If
 
-        ' Without a report or cube, the bracketed placeholders stay in the status bar.
-        DataAvailable = Not Me.OlapReport Is Nothing AndAlso Not Me.OlapReport.Cube Is Nothing
+        ' Without a cube, the bracketed placeholders stay in the status bar.
+        DataAvailable = Not Me.Cube Is Nothing
 
         If DataAvailable Then
-            Me.LSServer.Text = Me.OlapReport.Cube.Server.Name
-            Me.LSDatabase.Text = Me.OlapReport.Cube.Database.Caption
-            Me.LSCube.Text = Me.OlapReport.Cube.Caption
+            Me.SBPanelServer.Text = Me.Cube.Server.Name
+            Me.SBPanelDatabase.Text = Me.Cube.Database.Caption
+            Me.SBPanelCube.Text = Me.Cube.Caption
         End If
     End Sub
 
@@ -135,11 +135,11 @@ Partial Public Class PowerSegmentation
                 ' Results are kept only once the sender holds at least two snapshots. The current
                 ' snapshot is added to fresh data from GetSAData(False), and that data replaces
                 ' any earlier mvarSAData.
-                DataAvailable = (MySender.Snapshots.Count > 1)
+                DataAvailable = (MySender.PivotHistories.Count > 1)
                 If DataAvailable Then
-                    MySASnapshot = CType(MySender.Snapshot, SASnapshot)
-                    MySAData = CType(MySender.Analysis.GetSAData(False), SAData)
-                    MySAData.AddSnapshot(MySASnapshot)
+                    MySASnapshot = CType(MySender.GetSnapShot(), SASnapshot)
+                    MySAData = CType(MySender.SAData.Clone(False), SAData)
+                    MySAData.SASnapshot = MySASnapshot
                     Me.mvarSAData = MySAData
                 End If
 
@@ -196,15 +196,15 @@ Partial Public Class PowerSegmentation
 
         DataAvailable = True
         ' Comparing with True just gives the Nothing test. The run is passed on only when this
-        ' form has no Segmentation of its own and SAControl is set.
-        MyValue = (DataAvailable = Not Me.Segmentation Is Nothing)
+        ' form has no Segmentation of its own and mvarSegmentationControl is set.
+        MyValue = (DataAvailable = Not Me.SAData.Segmentation Is Nothing)
 
         If Not MyValue Then
-            MyValue = (DataAvailable = Not Me.SAControl Is Nothing)
+            MyValue = (DataAvailable = Not Me.mvarSegmentationControl Is Nothing)
             If MyValue Then
-                ' SAControl must be a SegmentationControl here, or the cast throws
+                ' mvarSegmentationControl must be a SegmentationControl here, or the cast throws
                 ' InvalidCastException.
-                CType(Me.SAControl, SegmentationControl).RunSegmentation(MySegmentation)
+                CType(Me.mvarSegmentationControl, SegmentationControl).RunSegmentation(MySegmentation)
             End If
         End If
 

@@ -31,7 +31,7 @@ Partial Public Class PowerSegmentation
     Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip _
        Implements ISuperToolTip.C1SuperTooltip
         Get
-            Return Me.SuperTooltip
+            Return Me.Caller.C1SuperTooltip
         End Get
     End Property
 
@@ -60,8 +60,8 @@ Partial Public Class PowerSegmentation
     Public ReadOnly Property ImageList32() As ImageList _
        Implements IImageList.ImageList32
         Get
-            ' The 16, 24 and 32 image list properties all return the same ILMain list.
-            Return ILMain
+            ' The 16, 24 and 32 image list properties all return the same Me.Caller.ImageList16 list.
+            Return Me.Caller.ImageList16
         End Get
     End Property
 
@@ -70,7 +70,7 @@ Partial Public Class PowerSegmentation
     Public ReadOnly Property ImageList16() As ImageList _
        Implements IImageList.ImageList16
         Get
-            Return ILMain
+            Return Me.Caller.ImageList16
         End Get
     End Property
 
@@ -79,7 +79,7 @@ Partial Public Class PowerSegmentation
     Public ReadOnly Property ImageList24() As ImageList _
        Implements IImageList.ImageList24
         Get
-            Return ILMain
+            Return Me.Caller.ImageList16
         End Get
     End Property
 
@@ -105,53 +105,6 @@ Partial Public Class PowerSegmentation
 
 #Region " ResetLanguage "
 
-    ''' <summary>
-    ''' Reapplies every caption from the current language texts. Call it after the language changes
-    ''' so the window matches.
-    ''' </summary>
-    Public Sub ResetLanguage() _
-       Implements ILocalization.ResetLanguage
-
-        Dim rp As Boolean
-
-        Me.SPCubeObjects.Text = SegmentationCubeObjectsText
-        Me.SPCubeObjects.ToolTipText = SegmentationCubeObjectsText
-
-        Me.PageDimensions.Text = SegmentationDimensionsText
-        Me.PageMeasures.Text = SegmentationMeasuresText
-        Me.PageSets.Text = SegmentationSetsText
-
-        Me.RTHome.Text = SegmentationHomeText
-
-        Me.RGGeneral.Text = SegmentationGeneralText
-        Me.RGMeasureGroup.Text = SegmentationMeasureGroupText
-        Me.RGClear.Text = SegmentationClearText
-
-        Me.MenuSave.Text = MenuSaveText
-        Me.MenuExecute.Text = MenuExecuteText
-        Me.MenuClearAll.Text = MenuClearAllText
-        Me.MenuHelp.Text = MenuHelpText
-
-        Me.RCBMeasureGroup.Label = SegmentationMeasureGroupLabelText
-
-        ' The node-size items are checked for Nothing before their captions are set, so this also
-        ' runs when they have not been created.
-        rp = (Me.MenuNodeSizeSmall IsNot Nothing)
-        If (rp) Then
-            Me.MenuNodeSizeSmall.Text = NodeSizeSmallText
-        End If
-
-        rp = (Me.MenuNodeSizeMedium IsNot Nothing)
-        If (rp) Then
-            Me.MenuNodeSizeMedium.Text = NodeSizeMediumText
-        End If
-
-        rp = (Me.MenuNodeSizeLarge IsNot Nothing)
-        If (rp) Then
-            Me.MenuNodeSizeLarge.Text = NodeSizeLargeText
-        End If
-
-    End Sub
 
 #End Region
 

@@ -1,3 +1,6 @@
+Imports Cydalio.Common
+Imports Cydalio.BIAnalysis.Segmentation
+
 ' PowerSegmentation: members its own code uses and no file of the first commit holds (issue 12).
 
 Partial Public Class PowerSegmentation
@@ -9,5 +12,23 @@ Partial Public Class PowerSegmentation
     Friend WithEvents HeaderMeasureData As Cydalio.Win.Controls.CPHeader
     Friend WithEvents HeaderRowData As Cydalio.Win.Controls.CPHeader
     Friend WithEvents HeaderTable As Cydalio.Win.Controls.CPHeader
+
+
+    ' The segmentation control: 008's AdomdSegmentationControl on the editor's data source and analysis, shown in the table panel.
+    Public ReadOnly Property SegmentationControl As BIAnalysis.Segmentation.SegmentationControl Implements ISegmentationControlEvents.SegmentationControl
+        Get
+            If Me.mvarSegmentationControl Is Nothing AndAlso mvarDataSource IsNot Nothing Then
+                Me.mvarSegmentationControl = BIAnalysis.Segmentation.AdomdSegmentationControl.CreateInstance(mvarDataSource, Me.SAData)
+                Me.mvarSegmentationControl.ColorSchema = Me.ColorSchema
+                Me.mvarSegmentationControl.Dock = DockStyle.Fill
+                Me.SPTable.Controls.Add(Me.mvarSegmentationControl)
+            End If
+            Return Me.mvarSegmentationControl
+        End Get
+    End Property
+
+    ' The editor keeps its designer's captions: no language text table holds others.
+    Public Sub ResetLanguage() Implements ILocalization.ResetLanguage
+    End Sub
 
 End Class
