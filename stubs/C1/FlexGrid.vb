@@ -1505,7 +1505,9 @@ Namespace C1.Win.C1FlexGrid
 
         Friend Sub OnLayoutChanged()
             If mUpdating > 0 OrElse Rows Is Nothing OrElse Cols Is Nothing Then Return
-            AutoScrollMinSize = New Size(Cols.Sum(Function(c) c.WidthDisplay), Rows.Sum(Function(r) r.HeightDisplay))
+            ' At least 1 in each direction: Mono's scroll bars take the extent less one as their maximum
+            ' and throw when a grid with rows but no columns (or the reverse) asks for a scroll bar.
+            AutoScrollMinSize = New Size(Math.Max(1, Cols.Sum(Function(c) c.WidthDisplay)), Math.Max(1, Rows.Sum(Function(r) r.HeightDisplay)))
             Repaint()
         End Sub
 
