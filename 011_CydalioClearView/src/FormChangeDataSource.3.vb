@@ -5,7 +5,7 @@ Imports Cydalio.Win.Connection
 Partial Public Class FormChangeDataSource
   Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-  Private Sub OnButtonReplaceConnection(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnButtonReplaceConnection(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonReplaceConnection.Click
 
     Dim MyDataSource As DataSource = Nothing
 
@@ -14,8 +14,7 @@ Partial Public Class FormChangeDataSource
     Dim MyClient As DataSourceClient = Solution.DataSourceClient
     If MyClient Is Nothing Then Exit Sub
 
-    Using MyDialog As New DialogSelectDataSource(MyClient, MainForm.ImageList, "MSOLAP", MainForm.ColorSchema, Me)
-      MyDialog.VisualStyle = MainForm.VisualStyle
+    Using MyDialog As New DialogSelectDataSource(MyClient, Me.Caller.ImageList16, "MSOLAP", Me.Caller.ColorSchema, Me)
       MyDialog.ShowDialog(Me)
       ' Cancelling, or a selection without a data source, leaves the current replacement and text
       ' boxes unchanged.
@@ -32,30 +31,30 @@ Partial Public Class FormChangeDataSource
     TextBoxReplaceCube.Text = MyDataSource.CubeName
 
   End Sub
-  Private Sub OnButtonScan(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnButtonScan(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonScan.Click
 
     Dim MySolutionNode As TreeNode
 
     If Solution Is Nothing Then Exit Sub
 
     mvarFirstPass = True
-    mvarTreeView.Nodes.Clear()
+    HsTreeView.TreeView.Nodes.Clear()
     ' BeginUpdate comes after Clear, and ExpandAll runs before EndUpdate, so the tree repaints
     ' once.
-    mvarTreeView.BeginUpdate()
-    MySolutionNode = mvarTreeView.Nodes.Add(Solution.DisplayName)
+    HsTreeView.TreeView.BeginUpdate()
+    MySolutionNode = HsTreeView.TreeView.Nodes.Add(Solution.DisplayName)
     MySolutionNode.SelectedImageIndex = 23
     MySolutionNode.ImageIndex = 23
     'tag data
     MySolutionNode.Tag = Solution
     AddReports(Solution, MySolutionNode)
-    mvarTreeView.ExpandAll()
-    mvarTreeView.EndUpdate()
+    HsTreeView.TreeView.ExpandAll()
+    HsTreeView.TreeView.EndUpdate()
     mvarFirstPass = False
     mvarNodeSelected = False
 
-    If mvarTreeView.Nodes.Count > 0 Then
-      SelectFirstNode(mvarTreeView.Nodes)
+    If HsTreeView.TreeView.Nodes.Count > 0 Then
+      SelectFirstNode(HsTreeView.TreeView.Nodes)
     End If
     EnableControls()
 
@@ -188,7 +187,7 @@ Partial Public Class FormChangeDataSource
                     HasPanels = MyPanel.DataSource.DisplayName.Equals(mvarFindDataSource.DisplayName)
                     If HasPanels Then
                       ' A new bold font is created for each matching node.
-                      Dim MyFont As New Font(mvarTreeView.Font, FontStyle.Bold)
+                      Dim MyFont As New Font(HsTreeView.TreeView.Font, FontStyle.Bold)
                       MyGroupNode.NodeFont = MyFont
                       MyGroupNode.Checked = True
                     End If
