@@ -46,4 +46,28 @@ Public Class PanelHeaderTests
 
         Assert.Equal({"Header Sales", "Header Sales", "Busy Sales"}, mvarEvents.ToArray())
     End Sub
+
+    <Fact>
+    Public Sub AHeaderTypeADesignerNamesDrawsItsCaption()
+        Dim MyPanel As New SmartPanel()
+        Dim MyHeader As New CPHeader()
+        MyHeader.Text = "Members data"
+        MyHeader.ForeColor = Color.Black
+        MyPanel.CPHeaders.Add(MyHeader)
+        MyPanel.Size = New Size(200, 120)
+        MyHeader.SuperHeaderType = SuperHeaderTypeEnum.Caption
+        Dim MyDark As Integer = 0
+
+        Using MyBitmap As New Bitmap(200, MyHeader.DrawBounds.Height), MyGraphics As Graphics = Graphics.FromImage(MyBitmap)
+            MyGraphics.Clear(Color.White)
+            MyHeader.InvokePaint(New PaintEventArgs(MyGraphics, MyHeader.DrawBounds))
+            For X As Integer = 0 To MyBitmap.Width - 1
+                For Y As Integer = 0 To MyBitmap.Height - 1
+                    If MyBitmap.GetPixel(X, Y).GetBrightness() < 0.5 Then MyDark += 1
+                Next
+            Next
+        End Using
+
+        Assert.True(MyDark > 0, "the caption was not drawn")
+    End Sub
 End Class
