@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings that 011's editors and dialogs (RankAnalysis, DialogDesignRankAnalysis, PowerSegmentation,
+''' Settings that 011's editors and dialogs (DialogDesignRankAnalysis, PowerSegmentation,
 ''' DialogLinkedParameters, PowerMDXEditor, PowerSQLEditor) set on their smart panels, viewers, grouper
 ''' and panel headers and that these hold under no other name, kept as stored values: the panels lay
 ''' out and paint with their own shares, offsets, borders and header types.
@@ -9,7 +9,6 @@ Partial Public Class SmartPanel
     Public Property NoDataText As String
     Public Property ShowSplitter As Boolean
     Public Property FocusBorderColor As Color
-    Public Property Draggable As Boolean
     Public Property ShowShadow As Boolean
     Public Property GradientAngle As Integer
     Public Property Style As Cydalio.Common.Constants.VisualStyle
@@ -28,14 +27,12 @@ Partial Public Class SmartPanelViewer
     Public Property Index As Integer
     Public Property ShowSplitter As Boolean
     Public Property FocusBorderColor As Color
-    Public Property Draggable As Boolean
     Public Property Indent As Integer
     Public Property SmallImage As Image
 End Class
 
 Partial Public Class SmartPanelGrouper
     Public Property FocusBorderColor As Color
-    Public Property Draggable As Boolean
 End Class
 
 Partial Public Class CPHeader
@@ -46,7 +43,6 @@ Partial Public Class CPHeader
     Public Property ShowMenuButton As Boolean
     Public Property SuperToolTip As Object
     Public Property ImageVisible As Boolean
-    Public Property ColorSchema As Cydalio.Common.Constants.ColorSchemaEnum
     Public Property GlyphHover As Image
     Public Property Gradient As Boolean
     Public Property GradientAngle As Integer
