@@ -1,3 +1,4 @@
+' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another DAX editor design.
 Imports Cydalio.Business
 Imports Cydalio.Security
 Imports Cydalio.Common
