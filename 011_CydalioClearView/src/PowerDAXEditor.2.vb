@@ -28,14 +28,13 @@ Partial Public Class PowerDAXEditor
 		mvarCaller = MyCaller
 		' The form receives key events before the focused control does.
 		Me.KeyPreview = True
-		Me.Caption = Me.mvarCaller.Panel.AlternateText
+		Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
 		Me.mvarDataSource = MySource.QueryDataSource
 
 		' Only this constructor sets the styles; the other two leave them Nothing.
-		Me.mvarPivotStyles = MySource.Table.Styles
+		Me.mvarPivotStyles = MySource.PivotStyles
 
 		Me.mvarIsNew = True
-		Me.SourcePanel.Visible = True
 
 		' Windows Forms raises DragOver and DragDrop only when AllowDrop is True.
 		Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
@@ -47,8 +46,8 @@ Partial Public Class PowerDAXEditor
 		AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
 
 		' A null or empty expression leaves the editor text as the designer set it.
-		If Not String.IsNullOrEmpty(MySource.Expression) Then
-			Me.MdxEditor.Text = MySource.Expression
+		If Not String.IsNullOrEmpty(MySource.CommandText) Then
+			Me.MdxEditor.Text = MySource.CommandText
 		End If
 
 		' Runs after the text is loaded and the handlers are attached, so it sees the starting
@@ -72,11 +71,10 @@ Partial Public Class PowerDAXEditor
         Me.LoadScripts()
 		Me.mvarCaller = MyCaller
 		Me.KeyPreview = True
-		Me.Caption = Me.mvarCaller.Panel.AlternateText
+		Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
 		Me.mvarDataSource = MyDAXQuery.DataSource
 		' Every constructor sets this to True, including the one that opens an existing query.
 		Me.mvarIsNew = True
-		Me.SourcePanel.Visible = True
 
 		Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
         AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
@@ -87,7 +85,7 @@ Partial Public Class PowerDAXEditor
         AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.KeyDown, New System.Windows.Forms.KeyEventHandler(AddressOf Me.OnActiveTextAreaKeyDown)
 
 		' Unlike the table constructor, the expression is assigned even when it is empty.
-		Me.MdxEditor.Text = MyDAXQuery.Expression
+		Me.MdxEditor.Text = MyDAXQuery.DAXCommand
         ' Only this constructor keeps the query; in the other two it stays Nothing.
         Me.mvarDAXQuery = MyDAXQuery
 
@@ -109,10 +107,9 @@ Partial Public Class PowerDAXEditor
         Me.LoadScripts()
         mvarCaller = MyCaller
         Me.KeyPreview = True
-        Me.Caption = Me.mvarCaller.Panel.AlternateText
+        Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
         Me.mvarDataSource = MySource
         Me.mvarIsNew = True
-        Me.SourcePanel.Visible = True
 
         Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
         AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, New System.Windows.Forms.DragEventHandler(AddressOf Me.OnMdxEditorDragOver)
@@ -160,9 +157,9 @@ Partial Public Class PowerDAXEditor
 
 	Public ReadOnly Property Cube() As Cydalio.Connectors.Olap.Cube
 		Get
-            ' DirectCast throws InvalidCastException when CubeObject is not a Cube; Nothing passes
+            ' The data source's cube; Nothing passes
             ' through as Nothing.
-            Return DirectCast(Me.DAXSources.CubeObject, Cydalio.Connectors.Olap.Cube)
+            Return DirectCast(Me.DataSource.Cube, Cydalio.Connectors.Olap.Cube)
         End Get
     End Property
 
@@ -170,20 +167,5 @@ Partial Public Class PowerDAXEditor
 
 
 
-	Public ReadOnly Property DAXFunctionSource() As Cydalio.Win.OLAP.DAXFunctionSource
-		Get
-			' Built once and cached. The function types selected at first access decide its
-			' content, and later selection changes do not rebuild it while the cached instance
-			' exists.
-			If Me.mvarPivotFunctionSource Is Nothing Then
-				Me.mvarPivotFunctionSource = DaxFunctionNavigator.GetDaxFunctionSource(Me.DataSource, Me.DaxTable, Me.FunctionTypeListBox.SelectedItems)
-                Me.mvarPivotFunctionSource.ColorSchema = Me.ColorSchema
-                Me.mvarPivotFunctionSource.Refresh()
-            End If
-
-            Return Me.mvarPivotFunctionSource
-
-        End Get
-    End Property
 
 End Class

@@ -23,48 +23,13 @@ Partial Public Class PowerDAXEditor
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IStatusBar, IDAXTableEvents, ISuperToolTip, ILicense, IColorSchema, IImageList
 
-    Overloads ReadOnly Property DAXTable() As DAXTable Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXTable
-        Get
-
-            Dim PivotStyle As PivotStyle
-
-            ' The table is built on first access only, so later changes to mvarPivotStyles do not
-            ' reach it.
-            If mvarDAXTable Is Nothing Then
-
-                mvarDAXTable = Me.PowerPanel.CreateDAXTable(Me.DAXConnection)
-
-                If Not mvarDAXTable Is Nothing Then
-                    mvarDAXTable.ImageList16 = Me.ImageList16
-                    mvarDAXTable.ImageList32 = Me.ImageList32
-                    mvarDAXTable.SuperToolTip = Me.SuperToolTip
-                    mvarDAXTable.License = Me.License
-                    mvarDAXTable.ColorSchema = Me.MainPanel.ColorSchema
-                    mvarDAXTable.StatusBar = Me.MainPanel.StatusBar
-                End If
-
-                ' The user's styles replace the table's styles only when there is at least one;
-                ' otherwise the table keeps its own.
-                If Not mvarPivotStyles Is Nothing AndAlso mvarPivotStyles.Count > 0 Then
-                    mvarDAXTable.PivotStyles.Clear()
-                    For Each PivotStyle In mvarPivotStyles
-                        mvarDAXTable.PivotStyles.Add(PivotStyle.Copy)
-                    Next
-                End If
-
-            End If
-
-            Return mvarDAXTable
-
-        End Get
-    End Property
 
     ''' <summary>
     ''' Returns the raw editor text, with surrounding whitespace kept.
     ''' </summary>
     Public ReadOnly Property DAXCommand() As String
         Get
-            Return Me.DAXEditor.Text
+            Return Me.MdxEditor.Text
         End Get
     End Property
 

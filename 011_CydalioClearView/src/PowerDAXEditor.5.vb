@@ -28,17 +28,17 @@ Partial Public Class PowerDAXEditor
 
         Select Case MyProperty
 
-            Case DAXTableEvents.onPreparing
+            Case DAXTableEvents.AnalysingQuery
                 Me.SetPanelProgress("Analyzing query...", True)
 
             ' Completion leaves the status bar as it is. Later onDisplaying, onDisplayed or
             ' onFinished events change it.
             Case DAXTableEvents.ExecutionCompleted
 
-            Case DAXTableEvents.onExecuting
+            Case DAXTableEvents.ExecutingQuery
                 Me.SetPanelProgress("Executing query...", True)
 
-            Case DAXTableEvents.onDisplaying
+            Case DAXTableEvents.DisplayingCellset
                 Me.SetPanelProgress("Displaying...", True)
 
             Case DAXTableEvents.onProgress
@@ -50,17 +50,17 @@ Partial Public Class PowerDAXEditor
             Case DAXTableEvents.ExecutionError
                 If MyData IsNot Nothing Then
                     MyError = TryCast(MyData, ErrorInfo.ApplicationError)
-                    If Not String.IsNullOrEmpty(MyError.Message) Then
-                        MessageBox.Show(MyError.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    If Not String.IsNullOrEmpty(MyError.Description) Then
+                        MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     End If
                 End If
                 ' The progress display is cleared even when no message box is shown.
                 Me.SetPanelProgress(String.Empty, False)
 
-            Case DAXTableEvents.onDisplayed
+            Case DAXTableEvents.DisplayedCellset
                 Me.SetPanelProgress(String.Empty, False)
 
-            Case DAXTableEvents.onCanceled
+            Case DAXTableEvents.ExecutionCancelled
                 Me.SetPanelProgress("Cancelling query...", True)
 
         End Select
@@ -159,16 +159,12 @@ Partial Public Class PowerDAXEditor
 
 
     Private Sub OnActiveTextAreaMouseUp(sender As Object, e As MouseEventArgs)
-        ' Parameter help is refreshed after each mouse or key release, so it tracks the cursor's
-        ' new position.
-        StartParameterHelp()
     End Sub
 
     Private Sub OnActiveTextAreaMouseDown(sender As Object, e As MouseEventArgs)
     End Sub
 
     Private Sub OnActiveTextAreaKeyUp(sender As Object, e As KeyEventArgs)
-        StartParameterHelp()
     End Sub
 
     Private Sub OnActiveTextAreaKeyDown(sender As Object, e As KeyEventArgs)

@@ -1,3 +1,4 @@
+' Left out (README): handlers of another DAX editor design (QueryEditor, DaxEditor go-to-line and find) that nothing wires.
 Partial Public Class PowerDAXEditor
 	Inherits C1.Win.C1Ribbon.C1RibbonForm
 
