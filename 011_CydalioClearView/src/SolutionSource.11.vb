@@ -105,11 +105,11 @@ Partial Public Class SolutionSource
 
       sheetTypes = New ReportSheetTypes
       ' The sheet is named after the data source's namespace.
-      sheetType = New ReportSheetType("Sheet 1", myDataSource.Namespace.ToString)
+      sheetType = New ReportSheetType("Sheet 1", myDataSource.ConnectionString)
       groupType = New ReportGroupType("Group 1")
       ' This builds a report of one sheet, holding one group, holding one SQL panel in user
       ' mode.
-      panelType = New ReportPanelType(QueryTypeEnum.SQL, sqlData, "PowerPanel 1", QueryUsageMode.User)
+      panelType = New ReportPanelType(QueryTypeEnum.SQL, sqlData, "PowerPanel 1", QueryUsageMode.Pivot)
 
       groupType.ReportPanelTypes.Add(panelType)
       sheetType.ReportGroupTypes.Add(groupType)

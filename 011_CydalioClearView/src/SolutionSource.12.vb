@@ -175,12 +175,12 @@ Partial Public Class SolutionSource
 
                     ' Same connection string, or the ID already exists on the target, uses the
                     ' two-argument Copy. Any other case also passes DeepLook.
-                    If String.Equals(oDSC.Connection.ConnectionString, oCopyDS.DataSourceClient.Connection.ConnectionString) Then
+                    If String.Equals(oDSC.RootFolder, oCopyDS.DataSourceClient.RootFolder) Then
                         oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
                     ElseIf oDSC.IsDataSourceIDExists(oCopyDS) Then
                         oDS = CType(oCopyDS.Clone(oDSC, vNewName), DataSource)
                     Else
-                        oDS = CType(oCopyDS.Clone(oDSC, vNewName, oCopyDS.DeepLook), DataSource)
+                        oDS = CType(oCopyDS.Clone(oDSC, vNewName, oCopyDS.DataSourceID), DataSource)
                     End If
 
                     If oDS IsNot Nothing Then

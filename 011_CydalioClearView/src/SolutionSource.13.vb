@@ -43,7 +43,7 @@ Partial Public Class SolutionSource
 
             ' Refuse the edit while open documents use this source, so no open document ever sees
             ' its connection change underneath it.
-            If Solutions.IsDataSourceInUse(DataObject) Then
+            If CType(Me.FindForm(), ISolutionClientObjects).IsDocumentsOpened(DataObject) Then
                 Message = String.Empty
                 Message &= "One or more of the opened documents uses the selected datasource." & vbCrLf
                 Message &= "Please close the opened documents before editing the datasource."
@@ -64,11 +64,11 @@ Partial Public Class SolutionSource
                     End Using
 
                     If Success Then
-                        If DataSources Is Nothing = False Then
+                        If DataObject.DataSourceClient IsNot Nothing Then
                             ' Remove, then add, so the collection keeps a single entry under this
                             ' key and it holds the edited object.
-                            DataSources.Remove(DataObject.DataSourceID)
-                            DataSources.Add(DataObject)
+                            DataObject.DataSourceClient.DataSources.Remove(DataObject.DataSourceClient.DataSources(DataObject.DataSourceID))
+                            DataObject.DataSourceClient.DataSources.Add(DataObject)
                             ' Tree nodes are found by upper-cased name. If no node matches, the
                             ' collection is updated but no solution is re-pointed.
                             RootNode = CType(GetNode(DataObject.DisplayName.ToUpper), TreeNode)
@@ -88,9 +88,9 @@ Partial Public Class SolutionSource
                     End Using
 
                     If Success Then
-                        If DataSources Is Nothing = False Then
-                            DataSources.Remove(DataObject.DataSourceID)
-                            DataSources.Add(DataObject)
+                        If DataObject.DataSourceClient IsNot Nothing Then
+                            DataObject.DataSourceClient.DataSources.Remove(DataObject.DataSourceClient.DataSources(DataObject.DataSourceID))
+                            DataObject.DataSourceClient.DataSources.Add(DataObject)
                             SQLNode = CType(GetNode(DataObject.DisplayName.ToUpper), TreeNode)
                             If SQLNode IsNot Nothing Then
                                 SQLNode.Collapse()
@@ -134,10 +134,10 @@ Partial Public Class SolutionSource
             ElseIf SourceCount > 1 Then
                 SelectedPanel = Nothing
 
-                Using DialogSelect As New DialogSelectSolutionObject(Solutions.Explorer, Solutions.ImageList, MySolution)
+                Using DialogSelect As New DialogSelectSolutionObject(Me.ColorSchema, Me.Caller.ImageList16, MySolution)
                     DialogSelect.ShowDialog(Me)
                     If DialogSelect.DialogOk Then
-                        SelectedPanel = CType(DialogSelect.GetObject(), ReportPanelType)
+                        SelectedPanel = DialogSelect.ReportPanelType
                     End If
                 End Using
 
@@ -168,7 +168,7 @@ Partial Public Class SolutionSource
 
                     MySolution = CType(TreeNode.Tag, SolutionFile)
 
-                    MySolution.ReplaceDataSource(MyDataSource)
+                    MySolution.ChangeDataSource(MyDataSource)
 
                 End If
             End If

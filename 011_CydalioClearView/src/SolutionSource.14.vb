@@ -145,8 +145,8 @@ Partial Public Class SolutionSource
         '<summary>
         '-Only if this workbook contains the solution document
         '</summary>
-        If IBaseDocument IsNot Nothing AndAlso IBaseDocument.BaseSolution IsNot Nothing Then
-            Solution = CType(IBaseDocument.BaseSolution, Cydalio.Solutions.Solution)
+        If IBaseDocument IsNot Nothing AndAlso IBaseDocument.CurrentSolution IsNot Nothing Then
+            Solution = CType(IBaseDocument.CurrentSolution, Cydalio.Solutions.Solution)
         End If
 
         If Solution Is Nothing Then
@@ -231,7 +231,6 @@ Partial Public Class SolutionSource
 
         ' The selected data source is assigned after the designer closes, so the returned builder
         ' always carries the source the user picked.
-        OlapSourceBuilder.DataSource = DataSource
 
         Return OlapSourceBuilder
 

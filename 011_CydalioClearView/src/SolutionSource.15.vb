@@ -81,14 +81,14 @@ Partial Public Class SolutionSource
 
         If panel Is Nothing Then Return Nothing
 
-        cube = CType(solutionDS.Connector, Cydalio.Connectors.Olap.Cube)
+        cube = CType(solutionDS.Cube, Cydalio.Connectors.Olap.Cube)
 
         If cube Is Nothing Then Return Nothing
 
-        If cube.Cube Is Nothing Then Return Nothing
+        If cube.Database.Cubes Is Nothing Then Return Nothing
 
         ' A connector with no cubes returns Nothing before the query editor opens.
-        If cube.Cube.Count <= 0 Then Return Nothing
+        If cube.Database.Cubes.Count <= 0 Then Return Nothing
 
         txtQuery = String.Empty
 
@@ -107,7 +107,6 @@ Partial Public Class SolutionSource
 
         pivotData = New Cydalio.Olap.Data.PivotData(cube, txtQuery, False)
 
-        pivotData.Fill(solutionDS)
 
         Return pivotData
 
@@ -165,13 +164,13 @@ Partial Public Class SolutionSource
 
         txtQuery = String.Empty
 
-        cube = CType(solutionDS.Connector, Cydalio.Connectors.Olap.Cube)
+        cube = CType(solutionDS.Cube, Cydalio.Connectors.Olap.Cube)
 
         If cube Is Nothing Then Return Nothing
 
-        If cube.Cube Is Nothing Then Return Nothing
+        If cube.Database.Cubes Is Nothing Then Return Nothing
 
-        If cube.Cube.Count <= 0 Then Return Nothing
+        If cube.Database.Cubes.Count <= 0 Then Return Nothing
 
         ' The query is the DAX editor's DAXCommand.
         Using mdxEditor As New PowerDAXEditor(panel, solutionDS)

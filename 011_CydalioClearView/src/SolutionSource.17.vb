@@ -129,11 +129,11 @@ Partial Public Class SolutionSource
         If MyVisible Then Exit Sub
 
         MySQL = String.Empty
-        MyCube = MyDataSource.SQL
+        MyCube = MyDataSource.Cube
 
         If MyCube Is Nothing Then Exit Sub
-        If MyCube.GetMeasures Is Nothing Then Exit Sub
-        MyVisible = MyCube.GetMeasures.Count <= 0
+        If MyCube.Measures Is Nothing Then Exit Sub
+        MyVisible = MyCube.Measures.Count <= 0
         If MyVisible Then Exit Sub
 
         MyEditor = New PowerMDXEditor(MyPowerPanel, MyDataSource)
@@ -152,11 +152,10 @@ Partial Public Class SolutionSource
         If Not String.IsNullOrEmpty(MySQL) Then
 
             MyPivotData = New PivotData(MyCube, MySQL, False)
-            Call MyPivotData.Init(MyDataSource)
 
             MyWorksheets = New ReportSheetTypes
             ' The report is always one sheet holding one group holding one panel.
-            MyWorksheet = New ReportSheetType("Sheet 1", MyDataSource.Conn)
+            MyWorksheet = New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
 
             MyGroup = New ReportGroupType("Group 1")
             MyReportPanel = New ReportPanelType(QueryTypeEnum.MDX, MyPivotData, "PowerPanel 1", QueryUsageMode.Normal)

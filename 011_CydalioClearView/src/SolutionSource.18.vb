@@ -150,7 +150,7 @@ Partial Public Class SolutionSource
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankAnalysis, MyRankAnalysis, "PowerPanel 1", QueryUsageMode.Normal)
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankStabilityQuery, MyRankAnalysis, "PowerPanel 1", QueryUsageMode.Normal)
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
@@ -189,7 +189,6 @@ Partial Public Class SolutionSource
         If Parser Is Nothing Then
             Return
         End If
-        Parser.DataSource = MyDataSource
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")

@@ -35,12 +35,12 @@ Partial Public Class SolutionSource
             ' A missing file is ignored silently; no message is shown.
             If (MySolutionFile Is Nothing) Then
                 Exit Sub
-            ElseIf MySolutionFile.ReportSheet Is Nothing Then
+            ElseIf MySolutionFile.ReportSheetTypes Is Nothing Then
                 'Files without report sheet are not considered as external reports
-            ElseIf MySolutionFile.ReportSheet.ReportId <= 0 Then
+            ElseIf MySolutionFile.ReportSheetTypes.Count <= 0 Then
                 'Files that are not external reports are not considered
             Else
-                DirectCast(Me.SolutionClient, IExecuteDocuments).Execute(MySolutionFile.ReportSheet, MySolutionFile.Name, True)
+                DirectCast(Me.Caller, IExecuteDocuments).Execute(MySolutionFile.ReportSheetTypes, MySolutionFile.Name, True)
             End If
         End If
     End Sub
@@ -161,7 +161,7 @@ Partial Public Class SolutionSource
             Else
                 myReportSheet = CType(myMenuItem.Tag, ReportSheetTypes)
                 ' The new dashboard is named after the connected solution client.
-                CType(Me.SolutionClient, IExecuteDocuments).Execute(myReportSheet, Me.SolutionClient.Name, False)
+                CType(Me.Caller, IExecuteDocuments).Execute(myReportSheet, myMenuItem.Text, False)
             End If
         End If
     End Sub

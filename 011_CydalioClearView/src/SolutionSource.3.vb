@@ -56,7 +56,7 @@ Partial Public Class SolutionSource
 
                     For Each MyFolder In MyFolders
 
-                        If MyFolder.IsComponentFolder Then
+                        If MyFolder.IsValid Then
 
                             MyChildParentNode = New TreeNode(MyFolder.DisplayName)
                             MyChildParentNode.SelectedImageIndex = 9
@@ -117,7 +117,7 @@ Partial Public Class SolutionSource
 
             For Each MyFile In MyFiles
 
-                If MyFile.IsComponentFile Then
+                If MyFile.IsValid Then
 
                     MyChildParentNode = New TreeNode(MyFile.Name)
                     MyChildParentNode.SelectedImageIndex = 36

@@ -61,4 +61,62 @@ Partial Public Class SolutionSource
         Next
         Return Nothing
     End Function
+    ''' <summary>
+    ''' The first node of the tree, at any depth, whose text upper-cased is MyKey (OnMenuEdit finds an
+    ''' edited data source's node by its upper-cased display name); Nothing if none.
+    ''' </summary>
+    Private Function GetNode(ByVal MyKey As String) As Object
+        Return FindNodeByText(Me.Nodes, MyKey)
+    End Function
+
+    Private Function FindNodeByText(ByVal MyNodes As TreeNodeCollection, ByVal MyKey As String) As TreeNode
+        Dim MyFound As TreeNode
+        For Each MyNode As TreeNode In MyNodes
+            If String.Equals(MyNode.Text.ToUpper, MyKey) Then Return MyNode
+            MyFound = FindNodeByText(MyNode.Nodes, MyKey)
+            If MyFound IsNot Nothing Then Return MyFound
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Points the solution file's panels at the data source of the chosen panel (SolutionFile.ChangeDataSource
+    ''' matches panels by data source ID). A panel with no data source changes nothing.
+    ''' </summary>
+    Private Sub SetReportSolutionFromReportPanelType(ByVal MyPanel As ReportPanelType, ByVal MySolution As SolutionFile)
+        If MyPanel Is Nothing OrElse MySolution Is Nothing Then Exit Sub
+        If TypeOf MyPanel.DataSource Is DataSource Then MySolution.ChangeDataSource(CType(MyPanel.DataSource, DataSource))
+    End Sub
+
+    ''' <summary>
+    ''' New DAX editor on a data source, as OnMenuNewSQLEditor does for SQL: the DAX editor's query becomes a
+    ''' report of one sheet, one group and one DAX panel, run in the window. Nothing (a cancelled dialog) does nothing.
+    ''' </summary>
+    Private Sub NewDAXEditor(ByVal MyDataSource As DataSource)
+        Dim MyQuery As String = String.Empty
+        Dim MyData As Cydalio.Win.OLAP.DAXData
+        Dim MySheetTypes As ReportSheetTypes
+        Dim MySheetType As ReportSheetType
+        Dim MyGroupType As ReportGroupType
+
+        If MyDataSource Is Nothing OrElse Me.Caller Is Nothing Then Exit Sub
+        Using MyEditor As New PowerDAXEditor(Me.Caller, MyDataSource)
+            MyEditor.ShowDialog(Me)
+            If MyEditor.DialogOk Then MyQuery = MyEditor.DAXCommand
+        End Using
+        If String.IsNullOrEmpty(MyQuery) Then Exit Sub
+
+        MyData = New Cydalio.Win.OLAP.DAXData()
+        MyData.Fill(MyDataSource)
+        MyData.Query = MyQuery
+
+        MySheetTypes = New ReportSheetTypes
+        MySheetType = New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
+        MyGroupType = New ReportGroupType("Group 1")
+        MyGroupType.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.DAXQuery, MyData, "PowerPanel 1"))
+        MySheetType.ReportGroupTypes.Add(MyGroupType)
+        MySheetTypes.Add(MySheetType)
+        CType(Me.Caller, IExecuteDocuments).Execute(MySheetTypes, True)
+    End Sub
+
 End Class
