@@ -62,101 +62,6 @@ Partial Public Class PowerMDXDesigner
 #Region "Events"
 
 
-    ''' <summary>
-    ''' Every branch works on D(1, 1) rather than on MySender.
-    ''' </summary>
-    Public Sub OnPivotTableEvents(ByRef MySender As PivotTable, ByVal MyProperty As PivotTableEvents, ByRef MyData As Object) Implements Cydalio.Win.OLAP.IPivotTableEvents.OnPivotTableEvents
-
-        Dim SkipOnQueryChange As Boolean
-
-
-        Select Case MyProperty
-            Case PivotTableEvents.QueryFinished
-
-                SkipOnQueryChange = D(1, 1).VisualPivot Is Nothing
-
-                ' Both design states skip the analysis, so analysis only runs outside design.
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design, DocumentStateEnum._dsnDesignConsole
-                    Case Else : SetPanelProgress("Analyzing query...", True) : ExcelAnalyseQuery(D(1, 1))
-                End Select
-
-            Case PivotTableEvents.QueryReady
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design, DocumentStateEnum._dsnDesignConsole
-                    Case Else : SetPanelProgress("Executing query...", True)
-                End Select
-
-            Case PivotTableEvents.QueryProcessed
-                SetPanelProgress("Displaying...", True)
-
-            Case PivotTableEvents.ChartValueMeasures
-                ' Only Design is excluded here, so the design console still re-runs the query
-                ' change and analysis.
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design
-                    Case Else : D(1, 1).VisualPivot.OnQueryChanged(True) : ExcelAnalyseQuery(D(1, 1))
-                End Select
-
-            Case PivotTableEvents.PivotTimerTicks
-
-                ' A timer tick starts segmentation, but never while in Design state.
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design
-                    Case Else : SetPanelProgress("Running Segmentation Analysis...", True) : ExcelSegmentation(D(1, 1))
-                End Select
-
-            Case PivotTableEvents.PivotPeriodTicks
-
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design
-                    Case Else : SetPanelProgress("Running Distribution Analysis...", True) : ExcelDistribute(D(1, 1))
-                End Select
-
-            Case PivotTableEvents.PivotValueTicks
-
-                Select Case D(1, 1).DocumentState
-                    Case DocumentStateEnum.Design
-                    Case Else : SetPanelProgress("Removing Segmentation Analysis...", True) : ExcelDeSegmentation(D(1, 1))
-                End Select
-
-            Case 13
-
-            Case PivotTableEvents.GridChartPageFieldChanged
-                ExcelSetLegend(D(1, 1), CType(MyData, PivotItems()))
-
-            Case PivotTableEvents.ChartEndUpdating
-
-            Case PivotTableEvents.GridEntriesRemoved
-
-                ' Dimension is read from the document at QueryGridbar.DocumentIndex, not from D(1,
-                ' 1).
-                QueryGridbar.Dimension = D(QueryGridbar.DocumentIndex).ExcelPivotTable.TableDimension
-                SkipOnQueryChange = CBool(D(1, 1).ExcelPivotTable.CountEntries(PivotAxis.ColumnAxis)) _
-                    And QueryGridbar.Entries.Count = 0
-
-            Case PivotTableEvents.PivotEntriesAdded
-
-            Case PivotTableEvents.PivotEntriesRemoved
-
-            Case PivotTableEvents.PivotEntriesMoved
-
-            Case PivotTableEvents.GridChartLeft, PivotTableEvents.GridChartRight
-
-            ' Order matters here. The message is shown before cancelling, and the status is
-            ' cleared and the panel menu rebuilt only after CancelQuery returns.
-            Case PivotTableEvents.Cancel
-
-                SetPanelProgress("Cancelling query...", True)
-                CancelQuery(D(1, 1))
-                D(1, 1).Query.ProgressBar.Visible = False
-                ' An empty text with False clears the label and resets the bar to 0.
-                SetPanelProgress(, False)
-                InitPanelMenuItems(Panel)
-
-        End Select
-
-    End Sub
 #End Region
 
 #Region "Initialisers"
@@ -173,52 +78,23 @@ Partial Public Class PowerMDXDesigner
     ''' SetPanelProgress() sets 0.
     ''' </summary>
     Public Sub SetPanelProgress(Optional ByVal MyText As String = "", Optional ByVal MySetProgressBar As Boolean = True) Implements IStatusBar.SetPanelProgress
-        PanelStatusLabel.Text = MyText
+        SBPanelStatus.Text = MyText
 
         If MySetProgressBar Then
-            If PanelStatusLabel.Text = "" Then
-                PanelProgressBar.Value = 0
+            If SBPanelStatus.Text = "" Then
+                SBProgressBar.Value = 0
             Else
-                PanelProgressBar.Value = 50
+                SBProgressBar.Value = 50
             End If
         Else
-            PanelProgressBar.Value = 0
+            SBProgressBar.Value = 0
         End If
 
         ' Forces an immediate repaint, because callers usually start long work on the same thread
         ' right after setting the text.
-        PanelStatusBar.Refresh()
+        CVSTatusBar.Refresh()
     End Sub
 
-    Public Sub SetStatusBarMenus() Implements IStatusBar.SetStatusBarMenus
-        Dim TempBool As Boolean
-
-        ' These bracketed values are fallbacks, replaced below when a document with a query
-        ' exists.
-        ChartTypeEditor.Text = "(" & CurrentChartType & ")"
-        ModelBoxEditor.Text = "(" & CurrentSliceModel & ")"
-        QueryStatusLabel.Text = "(" & CurrentOption & ")"
-
-        ' Tooltips are cleared on every call, so text set earlier never survives a refresh.
-        ChartTypeEditor.ToolTipText = String.Empty
-        ModelBoxEditor.ToolTipText = String.Empty
-        QueryStatusLabel.ToolTipText = String.Empty
-
-        ' Image 34 is only a default. An image already set is kept.
-        TempBool = QueryStatusLabel.Image Is Nothing
-        If TempBool Then
-            QueryStatusLabel.Image = StatusImageList.Images(34)
-        End If
-
-        ' Both CurrentDocument and its Query must be present before their values are used.
-        TempBool = CurrentDocument IsNot Nothing AndAlso CurrentDocument.Query IsNot Nothing
-
-        If TempBool Then
-            ChartTypeEditor.Text = CStr(CurrentDocument.Query.ChartType)
-            ModelBoxEditor.Text = CurrentDocument.Query.Model.ToString()
-            QueryStatusLabel.Text = CurrentDocument.Query.ToString()
-        End If
-    End Sub
 
     Public Sub SetCursor(ByVal MyCursor As System.Windows.Forms.Cursor) Implements IStatusBar.SetCursor
         Me.Cursor = MyCursor
@@ -233,7 +109,7 @@ Partial Public Class PowerMDXDesigner
     ''' </summary>
     Public ReadOnly Property C1SuperTooltip() As C1.Win.C1SuperTooltip.C1SuperTooltip Implements Cydalio.Common.ISuperToolTip.C1SuperTooltip
         Get
-            Return MyPowerExcelUtilities.C1SuperTooltip
+            Return mvarCaller.C1SuperTooltip
 
         End Get
     End Property
@@ -243,7 +119,7 @@ Partial Public Class PowerMDXDesigner
     ''' </summary>
     Public Property ShowToolTips() As Boolean Implements Cydalio.Common.ISuperToolTip.ShowToolTips
         Get
-            Return (MyPowerExcelUtilities.ShowToolTips)
+            Return (mvarCaller.ShowToolTips)
 
         End Get
         Set(ByVal Value As Boolean)
@@ -264,7 +140,7 @@ Partial Public Class PowerMDXDesigner
 
     Public ReadOnly Property License() As LicenseEnum Implements Cydalio.Common.ILicense.License
         Get
-            Return (MyPowerExcelUtilities.License)
+            Return (mvarCaller.License)
 
         End Get
     End Property
@@ -278,7 +154,7 @@ Partial Public Class PowerMDXDesigner
     ''' </summary>
     Public Property ColorSchema() As ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
         Get
-            Return (MyPowerExcelUtilities.ColorSchema)
+            Return (mvarCaller.ColorSchema)
 
         End Get
         Set(ByVal MyValue As ColorSchemaEnum)
@@ -292,21 +168,21 @@ Partial Public Class PowerMDXDesigner
 
     Public ReadOnly Property ImageList32() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList32
         Get
-            Return (MyPowerExcelUtilities.ImageList32)
+            Return (mvarCaller.ImageList32)
 
         End Get
     End Property
 
     Public ReadOnly Property ImageList16() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList16
         Get
-            Return (MyPowerExcelUtilities.ImageList16)
+            Return (mvarCaller.ImageList16)
 
         End Get
     End Property
 
     Public ReadOnly Property ImageList24() As System.Windows.Forms.ImageList Implements Cydalio.Common.IImageList.ImageList24
         Get
-            Return (MyPowerExcelUtilities.ImageList24)
+            Return (mvarCaller.ImageList24)
 
         End Get
 

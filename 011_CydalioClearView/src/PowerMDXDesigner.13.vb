@@ -40,108 +40,6 @@ Partial Public Class PowerMDXDesigner
 #End Region
 
 #Region "Menu"
-    Private Sub MenuSave_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim SingleFile As Cydalio.Solutions.SolutionFile
-
-        If Me.ParserBuilder Is Nothing Then
-            Return
-        End If
-
-        If Me.DataSource Is Nothing Then
-            Exit Sub
-        End If
-
-        If Me.DataSource.Parent Is Nothing Then
-            Exit Sub
-        End If
-
-        If Me.DataSource.Parent.Parent Is Nothing Then
-            Exit Sub
-        End If
-
-        SingleFile = Nothing
-
-        ' Open Form
-        Dim myForm As IPowerPanel = CType(Me.CallerForm, IPowerPanel)
-
-        Using myResults As DialogSave = _
-            New DialogSave(myForm, _
-               CType(Me.DataSource.Parent.Parent, Solution))
-
-            myResults.ShowDialog(Me)
-            SingleFile = CType(myResults.ReturnObject, SolutionFile)
-
-            ' Add the File
-            If SingleFile IsNot Nothing Then
-                Me.CallerForm.SolutionExplorer.AddFile(SingleFile)
-            End If
-        End Using
-
-        ' A cancelled dialog returns no file, and nothing is saved.
-        If SingleFile Is Nothing Then Return
-
-        ' All exceptions are swallowed. The file was already added to the explorer above, so it
-        ' stays there even if writing the query fails.
-        Try
-            Dim SingleSheetType As ReportSheetType
-            Dim myReportSheet1 As ReportSheet
-
-            Dim myGroup As ReportGroup
-            Dim myPanel As ReportPanel
-
-            Dim myGroupType As ReportGroupType
-            Dim myPanelType As ReportPanelType
-
-            ' See if the report exists
-            Dim SheetTypes As ReportSheetTypes = CType(PPCommonRoutines.GetReportSheetTypes(CVDashboardLayoutEnum.Undefined, Me.mvarDataSource.Parent.Parent), ReportSheetTypes)
-
-            If SheetTypes Is Nothing Then Exit Sub
-
-            If SheetTypes.Count <= 0 Then Exit Sub
-
-            ' Only the first sheet, group and panel type are used. Each is renamed after the
-            ' chosen file.
-            SingleSheetType = SheetTypes(0)
-            SingleSheetType.Name = SingleFile.Name
-
-            If SingleSheetType.ReportGroupTypes.Count <= 0 Then Exit Sub
-
-            ' Set Group
-            myGroupType = SingleSheetType.ReportGroupTypes(0)
-
-            If myGroupType.ReportPanelTypes.Count <= 0 Then Exit Sub
-
-            ' Now we have the group
-            ' Set Panel
-            myPanelType = myGroupType.ReportPanelTypes(0)
-
-            ' The panel type carries the cube, MDX and caption into the report that CreateReport
-            ' builds.
-            myPanelType.Text = SingleFile.Name
-            myPanelType.CubeName = Me.ParserBuilder.CubeName
-            myPanelType.MDX = Me.ParserBuilder.MDX
-            myPanelType.Text = Me.ParserBuilder.Caption
-
-            ' Set Report
-            CreateReport(SingleFile, _
-                SheetTypes, New Cydalio.Solutions.LinkedParameters, String.Empty, False)
-
-            ' This assumes CreateReport produced at least one sheet, group and panel, matching the
-            ' types passed in.
-            myReportSheet1 = SingleFile.ReportSheets(0)
-            myGroup = myReportSheet1.ReportGroups(0)
-
-            ' Now we have the panel.
-            myPanel = myGroup.ReportPanels(0)
-
-            If myPanel.Document Is Nothing Then Exit Sub
-
-            ' The query is written to the panel's document file. Without a document, nothing is
-            ' saved.
-            Me.ParserBuilder.Save(myPanel.Document.FileName, True)
-        Catch ex As Exception
-        End Try
-    End Sub
 #End Region
 
 #Region "Menu Security"
@@ -150,9 +48,9 @@ Partial Public Class PowerMDXDesigner
         ' branch.
         If MySender Is Nothing Then
             RTBSecurityContextCurrent.Checked = True
-            RTBSecurityContextUser.Checked = False
-            RTBSecurityContextRole.Checked = False
-            RTxtSecurityContextName.Enabled = False
+            RTBSecurityContextOther.Checked = False
+            RTBSecurityContextRoles.Checked = False
+            RTSecurityConextUser.Enabled = False
             RBSecurityConextUsersSelect.Enabled = False
             Return
         End If
@@ -161,32 +59,32 @@ Partial Public Class PowerMDXDesigner
         Select Case True
             Case MySender Is RTBSecurityContextCurrent
                 RTBSecurityContextCurrent.Checked = True
-                RTBSecurityContextUser.Checked = False
-                RTBSecurityContextRole.Checked = False
-                RTxtSecurityContextName.Enabled = False
+                RTBSecurityContextOther.Checked = False
+                RTBSecurityContextRoles.Checked = False
+                RTSecurityConextUser.Enabled = False
                 RBSecurityConextUsersSelect.Enabled = False
 
-            Case MySender Is RTBSecurityContextUser
+            Case MySender Is RTBSecurityContextOther
                 RTBSecurityContextCurrent.Checked = False
-                RTBSecurityContextUser.Checked = True
-                RTBSecurityContextRole.Checked = False
-                RTxtSecurityContextName.Enabled = True
+                RTBSecurityContextOther.Checked = True
+                RTBSecurityContextRoles.Checked = False
+                RTSecurityConextUser.Enabled = True
                 RBSecurityConextUsersSelect.Enabled = True
 
             ' A role name is typed by hand, so the name box is enabled but the directory user
             ' picker is not.
-            Case MySender Is RTBSecurityContextRole
+            Case MySender Is RTBSecurityContextRoles
                 RTBSecurityContextCurrent.Checked = False
-                RTBSecurityContextUser.Checked = False
-                RTBSecurityContextRole.Checked = True
-                RTxtSecurityContextName.Enabled = True
+                RTBSecurityContextOther.Checked = False
+                RTBSecurityContextRoles.Checked = True
+                RTSecurityConextUser.Enabled = True
                 RBSecurityConextUsersSelect.Enabled = False
 
             Case Else
                 RTBSecurityContextCurrent.Checked = True
-                RTBSecurityContextUser.Checked = False
-                RTBSecurityContextRole.Checked = False
-                RTxtSecurityContextName.Enabled = False
+                RTBSecurityContextOther.Checked = False
+                RTBSecurityContextRoles.Checked = False
+                RTSecurityConextUser.Enabled = False
                 RBSecurityConextUsersSelect.Enabled = False
         End Select
 
@@ -194,18 +92,18 @@ Partial Public Class PowerMDXDesigner
 
     Private Sub RBSecurityConextUsersSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim myForm As New FormSelectADUsers( _
-            Me.imgLibPowerPanel16, _
-            Me.ADConnectionString)
+            Me.ImageList16, _
+            Me.ColorSchema)
 
 
         Try
             myForm.ShowDialog(Me)
 
-            If myForm.IsSelected Then
-                If myForm.SelectedUser IsNot Nothing Then
+            If myForm.DialogOk Then
+                If myForm.ADUser IsNot Nothing Then
                     ' The domain comes from the logged-on user, not from the picked account, e.g.
                     ' DOMAIN\account.
-                    RTxtSecurityContextName.Text = (Environment.UserDomainName + "\" + CType(myForm.SelectedUser, ADUser).SAMAccountName)
+                    RTSecurityConextUser.Text = (Environment.UserDomainName + "\" + CType(myForm.ADUser, ADUser).SAMAccountName)
                 End If
             End If
         Finally
@@ -328,7 +226,7 @@ Partial Public Class PowerMDXDesigner
             ' The exact-type test ignores tags of a derived type, yet the index above has already
             ' moved to this entry.
             If mySingleHistory.Tag.GetType Is GetType(ParserBuilder) = True Then
-                Me.ParserBuilder = CType(mySingleHistory.Tag, ParserBuilder)
+                mvarParserBuilder = CType(mySingleHistory.Tag, ParserBuilder)
             End If
 
         Catch ex As Exception

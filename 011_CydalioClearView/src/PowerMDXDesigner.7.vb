@@ -21,7 +21,7 @@ Partial Public Class PowerMDXDesigner
 
         Try
 
-            FormFunctions = New Cydalio.Win.OLAP.Source.FormFunctions(Cube, MyParserFunction, EnableVBScript)
+            FormFunctions = New Cydalio.Win.OLAP.Source.FormFunctions(Cube, MyParserFunction, Me.ColorSchema)
 
             Dim DR As DialogResult
             ' Passing Me makes this designer the dialog's owner.

@@ -1,3 +1,4 @@
+' Left out (README): written for another design of the form (controls, history and pivot objects its designer does not hold); the plain versions the built form needs are in PowerMDXDesigner.Gaps.vb.
 #Region "IMPORTS"
 
 

@@ -25,62 +25,7 @@ Partial Public Class PowerMDXDesigner
 
 #End Region
 
-    Private Sub OnMeasureGroupSelected(ByVal MySender As Object, ByVal e As EventArgs)
 
-        Dim mgBtn As RibbonButton
-
-        If MySender Is Nothing Then Exit Sub
-
-        mgBtn = TryCast(MySender, RibbonButton)
-
-        If mgBtn Is Nothing Then Exit Sub
-        If mgBtn.Tag Is Nothing Then Exit Sub
-
-        ' The exact runtime type is compared, so a subclass of MeasureGroups or MeasureGroup
-        ' matches neither branch and the click does nothing.
-        If mgBtn.Tag.GetType() Is GetType(MeasureGroups) Then
-
-            ' Errors while clearing the tabs are swallowed so the button below is still checked.
-            Try
-                tabAbout.ClearContent()
-                tabConfirm.ClearContent()
-                tabResults.ClearContent()
-            Catch ex As Exception
-            End Try
-            Me.RibbonBuilder.RibbonCheck(mgBtn)
-
-        ElseIf mgBtn.Tag.GetType() Is GetType(MeasureGroup) Then
-
-            ' Errors while filling the tabs are swallowed so the button below is still checked.
-            Try
-                tabAbout.FillContent(CType(mgBtn.Tag, MeasureGroup))
-                tabConfirm.FillContent(CType(mgBtn.Tag, MeasureGroup))
-                tabResults.FillContent(CType(mgBtn.Tag, MeasureGroup))
-            Catch ex As Exception
-            End Try
-            Me.RibbonBuilder.RibbonCheck(mgBtn)
-
-        End If
-
-    End Sub
-
-    Protected Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-        If Not mvarPivotQuery Is Nothing Then
-            Try
-
-                OlapReportBuilder.OnExecute(mvarPivotQuery, True)
-
-            Catch EX As Exception
-
-            End Try
-        End If
-
-        ' The dialog is hidden and counted as accepted even when the execute above threw.
-        Me.Hide()
-        mvarDialogOk = True
-
-    End Sub
 
     Protected Sub OnButtonCancelClick(ByVal MySender As Object, ByVal e As System.EventArgs)
 
@@ -100,7 +45,7 @@ Partial Public Class PowerMDXDesigner
             Case Keys.Enter
                 ' Enter is ignored while OK is disabled, so the keyboard cannot get past the
                 ' button's state. Escape and F1 always act.
-                If Not Me.cmdOK.Enabled Then Exit Sub
+                If Not Me.ButtonOK.Enabled Then Exit Sub
                 Me.OnButtonOkClick(Nothing, EventArgs.Empty)
 
             Case Keys.Escape
@@ -113,17 +58,6 @@ Partial Public Class PowerMDXDesigner
 
     End Sub
 
-    Private Sub PivotTableWindow_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
-
-        ' Focus moves to the design grid only on the first Shown event.
-        If Not mvarIsShown Then
-            mvarIsShown = True
-            If Not Me.OlapReportBuilder Is Nothing Then
-                Me.DesignGrid.Select()
-            End If
-        End If
-
-    End Sub
 
 
 End Class
