@@ -545,7 +545,7 @@ Partial Class PowerDAXEditor
         'TabCubeObjects
         '
         Me.TabCubeObjects.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
-        Me.TabCubeObjects.BoldSelectedPage = True
+        Me.TabCubeObjects.BoldSelected = True
         Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
         Me.TabCubeObjects.ControlBottomOffset = 0
         Me.TabCubeObjects.ControlLeftOffset = 0
@@ -570,7 +570,7 @@ Partial Class PowerDAXEditor
         Me.TabCubeObjects.PositionTop = False
         Me.TabCubeObjects.RaisedTabs = True
         Me.TabCubeObjects.SelectedPageIndex = 0
-        Me.TabCubeObjects.SelectedTab = Me.PageDimensions
+        Me.TabCubeObjects.SelectedTabPage = Me.PageDimensions
         Me.TabCubeObjects.ShrinkPagesToFit = True
         Me.TabCubeObjects.Size = New System.Drawing.Size(197, 473)
         Me.TabCubeObjects.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.TabControl
@@ -690,7 +690,7 @@ Partial Class PowerDAXEditor
         Me.SPVData.ControlTopOffset = 0
         Me.SPVData.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPVData.Dockable = False
-        Me.SPVData.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPVData.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPVData.ID = "_3AF3475-683B-403F-8BE3-F7A717C82D8"
         Me.SPVData.ImageIndex = 0
         Me.SPVData.Location = New System.Drawing.Point(0, 0)
@@ -700,8 +700,8 @@ Partial Class PowerDAXEditor
         Me.SPVData.PanelResizable = False
         Me.SPVData.Size = New System.Drawing.Size(592, 172)
         Me.SPVData.PanelResizeImage = Nothing
-        Me.SPVData.Panels.Add(Me.SPTable)
-        Me.SPVData.Spacing = 4
+        Me.SPVData.SmartPanels.Add(Me.SPTable)
+        Me.SPVData.SplitterbarSize = 4
         Me.SPVData.TabIndex = 0
         Me.SPVData.Text = "SmartPanelViewer1"
         '
@@ -715,9 +715,9 @@ Partial Class PowerDAXEditor
         Me.SPTable.ControlTopOffset = 0
         Me.SPTable.CPHeaders.Add(Me.CPHeader1)
         Me.SPTable.Dockable = False
-        Me.SPTable.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPTable.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPTable.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPTable.HeaderVisible = True
+        Me.SPTable.ShowHeaders = True
         Me.SPTable.ImageIndex = 0
         Me.SPTable.Location = New System.Drawing.Point(0, 0)
         Me.SPTable.Name = "SPTable"
@@ -725,23 +725,23 @@ Partial Class PowerDAXEditor
         Me.SPTable.PanelID = "_93301B3-DFA7-4946-B801-73495F36DF8"
         Me.SPTable.PanelPercent = New Decimal(New Integer() {100, 0, 0, 0})
         Me.SPTable.Resizable = True
-        Me.SPTable.Selected = False
+        Me.SPTable.IsActive = False
         Me.SPTable.Size = New System.Drawing.Size(592, 172)
         Me.SPTable.SmartPanelViewer = Me.SPVData
         Me.SPTable.TabIndex = 0
         '
         'CPHeader1
         '
-        Me.CPHeader1.BackColor = System.Drawing.Color.Transparent
+        Me.CPHeader1.BackColor1 = System.Drawing.Color.Transparent
         Me.CPHeader1.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeader1.Bounds = New System.Drawing.Rectangle(0, 0, 592, 21)
-        Me.CPHeader1.Caption = ""
+        Me.CPHeader1.DrawBounds = New System.Drawing.Rectangle(0, 0, 592, 21)
+        Me.CPHeader1.Text = ""
         Me.CPHeader1.Font = New System.Drawing.Font("Tahoma", 8.0!)
         Me.CPHeader1.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CPHeader1.Icon = Nothing
+        Me.CPHeader1.Image = Nothing
         Me.CPHeader1.Image = Nothing
         Me.CPHeader1.IsExpanded = True
-        Me.CPHeader1.Padding = 3
+        Me.CPHeader1.Indent = 3
         Me.CPHeader1.ShowCloseButton = False
         Me.CPHeader1.ShowExpandButton = False
         Me.CPHeader1.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.SmartPanel
@@ -784,9 +784,9 @@ Partial Class PowerDAXEditor
         Me.SPMdx.CPHeaders.Add(Me.CPHeader2)
         Me.SPMdx.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SPMdx.Dockable = False
-        Me.SPMdx.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
+        Me.SPMdx.DrawBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
         Me.SPMdx.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
-        Me.SPMdx.HeaderVisible = True
+        Me.SPMdx.ShowHeaders = True
         Me.SPMdx.ImageIndex = 0
         Me.SPMdx.Location = New System.Drawing.Point(0, 0)
         Me.SPMdx.Name = "SPMdx"
@@ -794,7 +794,7 @@ Partial Class PowerDAXEditor
         Me.SPMdx.PanelID = "_DD929FF-5DF7-4898-B92E-332686661A4"
         Me.SPMdx.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
         Me.SPMdx.Resizable = True
-        Me.SPMdx.Selected = False
+        Me.SPMdx.IsActive = False
         Me.SPMdx.Size = New System.Drawing.Size(590, 317)
         Me.SPMdx.SmartPanelViewer = Nothing
         Me.SPMdx.TabIndex = 1
@@ -819,16 +819,16 @@ Partial Class PowerDAXEditor
         '
         'CPHeader2
         '
-        Me.CPHeader2.BackColor = System.Drawing.SystemColors.Control
+        Me.CPHeader2.BackColor1 = System.Drawing.SystemColors.Control
         Me.CPHeader2.BorderColor = System.Drawing.Color.Transparent
-        Me.CPHeader2.Bounds = New System.Drawing.Rectangle(0, 0, 590, 21)
-        Me.CPHeader2.Caption = ""
+        Me.CPHeader2.DrawBounds = New System.Drawing.Rectangle(0, 0, 590, 21)
+        Me.CPHeader2.Text = ""
         Me.CPHeader2.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.CPHeader2.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.CPHeader2.Icon = Nothing
+        Me.CPHeader2.Image = Nothing
         Me.CPHeader2.Image = Nothing
         Me.CPHeader2.IsExpanded = True
-        Me.CPHeader2.Padding = 3
+        Me.CPHeader2.Indent = 3
         Me.CPHeader2.ShowCloseButton = False
         Me.CPHeader2.ShowExpandButton = False
         Me.CPHeader2.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.SmartPanel
