@@ -13,5 +13,10 @@ Public Enum DAXTableEvents
     ExecutionError
     ExecutionCancelled
     ExecutionCancelling
+    ''' <summary>
+    ''' Handled by the DAX editor's status bar (011 PowerDAXEditor.5); nothing raises them yet.
+    ''' </summary>
+    onProgress
+    onFinished
 End Enum
 End Namespace
