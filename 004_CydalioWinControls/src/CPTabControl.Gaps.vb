@@ -2,7 +2,7 @@ Imports Cydalio.Common.Constants
 
 ''' <summary>
 ''' Settings that 011's editors and dialogs (DialogDesignRankAnalysis, PowerSegmentation,
-''' PowerMDXEditor) set on the tab control and its pages and that these hold under no other name,
+''' PowerMDXEditor, PowerDAXEditor) set on the tab control and its pages and that these hold under no other name,
 ''' kept as stored values; the language the dialog gives the control is kept the same way.
 ''' </summary>
 Partial Public Class CPTabControl
@@ -15,6 +15,7 @@ Partial Public Class CPTabControl
     Public Property ImageVisible As Boolean
     Public Property Multiline As Boolean
     Public Property HoverUnderline As Boolean
+    Public Property RaisedTabs As Boolean
     Public Property Languages As LanguageEnum
 
     Public Sub SetLanguage(ByVal MyLanguage As LanguageEnum)

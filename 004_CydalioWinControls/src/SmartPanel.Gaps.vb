@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Settings that 011's editors and dialogs (DialogDesignRankAnalysis, PowerSegmentation,
-''' DialogLinkedParameters, PowerMDXEditor, PowerSQLEditor) set on their smart panels, viewers, grouper
+''' DialogLinkedParameters, PowerMDXEditor, PowerSQLEditor, PowerDAXEditor) set on their smart panels, viewers, grouper
 ''' and panel headers and that these hold under no other name, kept as stored values: the panels lay
 ''' out and paint with their own shares, offsets, borders and header types.
 ''' </summary>
@@ -14,6 +14,8 @@ Partial Public Class SmartPanel
     Public Property Style As Cydalio.Common.Constants.VisualStyle
     Public Property HeaderFont As Font
     Public Property Source As Object
+    Public Property Dockable As Boolean
+    Public Property ImageIndex As Integer
 
     ''' <summary>The panel's content controls, read as objects (the first is the query the panel shows).</summary>
     Public ReadOnly Property Items() As IList
@@ -29,6 +31,9 @@ Partial Public Class SmartPanelViewer
     Public Property FocusBorderColor As Color
     Public Property Indent As Integer
     Public Property SmallImage As Image
+    Public Property Dockable As Boolean
+    Public Property ImageIndex As Integer
+    Public Property PanelResizeImage As Image
 End Class
 
 Partial Public Class SmartPanelGrouper
