@@ -25,7 +25,7 @@ Public Class SplashScreen
 
         End Sub
 
-        Private Sub OnTick(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub OnTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_Timer.Tick
             If Me.HideSplash Then
                 ' The timer is stopped first so no further tick runs against the closing form.
                 Me.m_Timer.Enabled = False
