@@ -557,15 +557,15 @@ Partial Class PowerDAXEditor
         Me.TabCubeObjects.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TabCubeObjects.DragFromControl = False
         Me.TabCubeObjects.FlatBorderColor = System.Drawing.Color.FromArgb(CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer), CType(CType(127, Byte), Integer))
-        Me.TabCubeObjects.FlatMode = True
+        Me.TabCubeObjects.Flat = True
         Me.TabCubeObjects.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.TabCubeObjects.HighlightBorderColor = System.Drawing.Color.FromArgb(CType(CType(49, Byte), Integer), CType(CType(106, Byte), Integer), CType(CType(197, Byte), Integer))
         Me.TabCubeObjects.HighlightColor = System.Drawing.Color.White
         Me.TabCubeObjects.HotTextColor = System.Drawing.Color.FromArgb(CType(CType(59, Byte), Integer), CType(CType(135, Byte), Integer), CType(CType(255, Byte), Integer))
-        Me.TabCubeObjects.IDEPixelBorder = False
+        Me.TabCubeObjects.BorderVisible = False
         Me.TabCubeObjects.ImageList = Nothing
         Me.TabCubeObjects.Location = New System.Drawing.Point(0, 21)
-        Me.TabCubeObjects.MainColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
+        Me.TabCubeObjects.ColorSchema = Cydalio.Common.Constants.ColorSchemaEnum.Silver
         Me.TabCubeObjects.Name = "TabCubeObjects"
         Me.TabCubeObjects.PositionTop = False
         Me.TabCubeObjects.RaisedTabs = True
@@ -587,7 +587,7 @@ Partial Class PowerDAXEditor
         '
         Me.PageDimensions.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageDimensions.BorderColor = System.Drawing.Color.Transparent
-        Me.PageDimensions.HeaderBackColor = System.Drawing.Color.Transparent
+        Me.PageDimensions.ButtonColor = System.Drawing.Color.Transparent
         Me.PageDimensions.HeaderImage = Nothing
         Me.PageDimensions.HeaderRectangle = New System.Drawing.Rectangle(1, 1, 195, 23)
         Me.PageDimensions.Icon = Nothing
@@ -605,7 +605,7 @@ Partial Class PowerDAXEditor
         '
         Me.PageMeasures.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageMeasures.BorderColor = System.Drawing.Color.Transparent
-        Me.PageMeasures.HeaderBackColor = System.Drawing.Color.Transparent
+        Me.PageMeasures.ButtonColor = System.Drawing.Color.Transparent
         Me.PageMeasures.HeaderImage = Nothing
         Me.PageMeasures.HeaderRectangle = New System.Drawing.Rectangle(1, 426, 195, 23)
         Me.PageMeasures.Icon = Nothing
@@ -623,7 +623,7 @@ Partial Class PowerDAXEditor
         '
         Me.PageSets.BackColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(228, Byte), Integer))
         Me.PageSets.BorderColor = System.Drawing.Color.Transparent
-        Me.PageSets.HeaderBackColor = System.Drawing.Color.Transparent
+        Me.PageSets.ButtonColor = System.Drawing.Color.Transparent
         Me.PageSets.HeaderImage = Nothing
         Me.PageSets.HeaderRectangle = New System.Drawing.Rectangle(1, 449, 195, 23)
         Me.PageSets.Icon = Nothing
@@ -697,7 +697,7 @@ Partial Class PowerDAXEditor
         Me.SPVData.Name = "SPVData"
         Me.SPVData.PanelDirection = Cydalio.Win.Controls.SmartPanelViewer.PanelDirectionEnum.Vertical
         Me.SPVData.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.SPVData.PanelResizable = False
+        Me.SPVData.Resizable = False
         Me.SPVData.Size = New System.Drawing.Size(592, 172)
         Me.SPVData.PanelResizeImage = Nothing
         Me.SPVData.SmartPanels.Add(Me.SPTable)
@@ -740,10 +740,10 @@ Partial Class PowerDAXEditor
         Me.CPHeader1.ForeColor = System.Drawing.SystemColors.ControlText
         Me.CPHeader1.Image = Nothing
         Me.CPHeader1.Image = Nothing
-        Me.CPHeader1.IsExpanded = True
+        Me.CPHeader1.Expanded = True
         Me.CPHeader1.Indent = 3
         Me.CPHeader1.ShowCloseButton = False
-        Me.CPHeader1.ShowExpandButton = False
+        Me.CPHeader1.IsCollapsible = False
         Me.CPHeader1.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.SmartPanel
         Me.CPHeader1.Tag = Nothing
         Me.CPHeader1.Text = "Table Results"
@@ -827,10 +827,10 @@ Partial Class PowerDAXEditor
         Me.CPHeader2.ForeColor = System.Drawing.SystemColors.ControlText
         Me.CPHeader2.Image = Nothing
         Me.CPHeader2.Image = Nothing
-        Me.CPHeader2.IsExpanded = True
+        Me.CPHeader2.Expanded = True
         Me.CPHeader2.Indent = 3
         Me.CPHeader2.ShowCloseButton = False
-        Me.CPHeader2.ShowExpandButton = False
+        Me.CPHeader2.IsCollapsible = False
         Me.CPHeader2.SuperHeaderType = Cydalio.Win.Controls.SuperHeaderTypeEnum.SmartPanel
         Me.CPHeader2.Tag = Nothing
         Me.CPHeader2.Text = "DAX"
