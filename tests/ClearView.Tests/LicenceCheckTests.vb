@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 Imports Lormetro.Core
 Imports Xunit
@@ -28,6 +29,36 @@ Public Class LicenceCheckTests
     Public Sub TrialPassesUntilItsLastDay()
         Assert.True(CheckKeyData(New KeyActivationData With {.IsTrial = True, .ValidToDateUtc = DateTime.Now.Date.AddDays(1)}))
         Assert.True(CheckKeyData(New KeyActivationData With {.IsTrial = True, .ValidToDateUtc = DateTime.Now.Date}))
+    End Sub
+
+    ' An expired trial asks for a key again (DialogActivation); with the dialog cancelled no key comes back, a message says
+    ' so, and the check refuses. A watcher closes each modal form the check opens, as a user would cancel it.
+    <Fact>
+    Public Sub ExpiredTrialRefusedWhenNoNewKeyIsGiven()
+        Dim MyShown As New List(Of String)
+        Dim MyDone As Boolean = False
+        Dim MyWatcher As New System.Threading.Thread(
+            Sub()
+                While Not MyDone
+                    System.Threading.Thread.Sleep(200)
+                    For Each MyForm As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
+                        If MyForm.Visible AndAlso MyForm.Modal Then
+                            SyncLock MyShown
+                                MyShown.Add(MyForm.GetType().Name)
+                            End SyncLock
+                            MyForm.BeginInvoke(New Action(AddressOf MyForm.Close))
+                        End If
+                    Next
+                End While
+            End Sub)
+        MyWatcher.IsBackground = True
+        MyWatcher.Start()
+        Try
+            Assert.False(CheckKeyData(New KeyActivationData With {.IsTrial = True, .ValidToDateUtc = DateTime.Now.Date.AddDays(-1)}))
+        Finally
+            MyDone = True
+        End Try
+        Assert.Contains("DialogActivation", MyShown)
     End Sub
 
 End Class
