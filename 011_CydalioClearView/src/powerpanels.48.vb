@@ -1,3 +1,4 @@
+' Left out (README): members called by nothing that builds (PowerPanels' 3D chart settings menus; PowerWindow holds its own CreateChart3dSettingsMenus/CreateChart3dAxis), resting on ribbon groups and handlers of another design.
 Imports Cydalio.SysServer.Common
 Imports Cydalio.Win.OLAP
 Imports Cydalio.Win.Controls
