@@ -142,6 +142,11 @@ Partial Public Class PowerMDXDesigner
             AddObjects(mvarParserBuilder.SubcubeParser, mvarSubcubeData)
             AddFunctions(mvarParserBuilder.RowParser.ParserFunctions, mvarRowFunctionOlapReport)
             AddFunctions(mvarParserBuilder.ColumnParser.ParserFunctions, mvarColumnFunctionOlapReport)
+            ' The axes are prepared as ParserBuilder.Clone(True) prepares them.
+            mvarParserBuilder.ColumnParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, False)
+            mvarParserBuilder.RowParser.PrepareMdx(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow, False)
+            mvarParserBuilder.SubcubeParser.PrepareMdxForSubcube(mvarParserBuilder.Cube, True)
+            mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
             MyMdx = mvarParserBuilder.DefaultMdx
         End If
         Me.MdxEditor.Text = MyMdx

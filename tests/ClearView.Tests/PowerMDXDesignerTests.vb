@@ -1,0 +1,67 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The MDX designer the Solutions explorer and the window open, on the ADOMD stand-in's sample cube (SampleCube.xml): it
+''' places the cube browsers and the data and function lists in its panels, and builds its query from what the lists hold.
+''' </summary>
+Public Class PowerMDXDesignerTests
+    Implements IDisposable
+
+    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "PowerMDXDesignerTests" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mvarWindow.Dispose()
+        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
+    End Sub
+
+    Private Function SampleSource() As DataSource
+        Directory.CreateDirectory(mvarDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
+        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+    End Function
+
+    Private Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
+        Dim MyFound As New List(Of T)
+        For Each MyChild As Control In MyParent.Controls
+            If TypeOf MyChild Is T Then MyFound.Add(CType(MyChild, T))
+            MyFound.AddRange(FindAll(Of T)(MyChild))
+        Next
+        Return MyFound
+    End Function
+
+    <Fact>
+    Public Sub ShowsTheCubeAndBuildsTheQueryFromItsLists()
+        Dim MySource As DataSource = SampleSource()
+        Using MyDesigner As New PowerMDXDesigner(CType(mvarWindow, IPowerPanel), MySource)
+            MyDesigner.Show()
+            Application.DoEvents()
+
+            ' Dimensions, measures and sets browsers; row, column, filter and sub-cube lists; row and column functions.
+            Assert.Equal(3, FindAll(Of DimOlapReport)(MyDesigner).Count)
+            Dim MyLists As List(Of DataOlapReport) = FindAll(Of DataOlapReport)(MyDesigner)
+            Assert.Equal(4, MyLists.Count)
+            Assert.Equal(2, FindAll(Of FunctionOlapReport)(MyDesigner).Count)
+            Assert.NotNull(MyDesigner.PivotTable)
+            Assert.False(MyDesigner.DialogOk)
+
+            ' A measure on the columns gives a query.
+            Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
+            Dim MyMeasure As Object = MyCube.Measures(0)
+            Dim MyColumns As DataOlapReport = MyLists.Single(Function(l) l.DataType = DataOlapReportEnum.ColumnData)
+            MyColumns.Items.Add(New ListViewItem("measure") With {.Tag = MyMeasure})
+            MyDesigner.UpdateData(True)
+            Assert.Contains("SELECT", MyDesigner.ParserBuilder.DefaultMdx)
+            Assert.Equal(1, MyDesigner.PivotHistories.Count)
+
+            MyDesigner.Hide()
+        End Using
+    End Sub
+
+End Class
