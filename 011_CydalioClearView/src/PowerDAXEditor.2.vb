@@ -28,7 +28,7 @@ Partial Public Class PowerDAXEditor
 		mvarCaller = MyCaller
 		' The form receives key events before the focused control does.
 		Me.KeyPreview = True
-		Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
+		If Me.mvarCaller.CurrentPanel IsNot Nothing Then Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
 		Me.mvarDataSource = MySource.QueryDataSource
 
 		' Only this constructor sets the styles; the other two leave them Nothing.
@@ -71,7 +71,7 @@ Partial Public Class PowerDAXEditor
         Me.LoadScripts()
 		Me.mvarCaller = MyCaller
 		Me.KeyPreview = True
-		Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
+		If Me.mvarCaller.CurrentPanel IsNot Nothing Then Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
 		Me.mvarDataSource = MyDAXQuery.DataSource
 		' Every constructor sets this to True, including the one that opens an existing query.
 		Me.mvarIsNew = True
@@ -107,7 +107,7 @@ Partial Public Class PowerDAXEditor
         Me.LoadScripts()
         mvarCaller = MyCaller
         Me.KeyPreview = True
-        Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
+        If Me.mvarCaller.CurrentPanel IsNot Nothing Then Me.Text = Me.mvarCaller.CurrentPanel.PanelCaption
         Me.mvarDataSource = MySource
         Me.mvarIsNew = True
 

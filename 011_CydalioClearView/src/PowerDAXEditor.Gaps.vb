@@ -40,14 +40,17 @@ Partial Public Class PowerDAXEditor
         End Get
     End Property
 
-    ' The function list fills the functions tab (called by the constructors).
+    ' The function list fills the functions tab (called by the constructors). It takes the window's images, so it is
+    ' placed once the caller is known (the data source constructor calls this before setting it; DAXOnLoad places it then).
     Private Sub LoadScripts()
+        If mvarCaller Is Nothing OrElse Me.PageFunctions.Controls.Contains(Me.DAXFunctionSource) Then Exit Sub
         Me.DAXFunctionSource.Dock = DockStyle.Fill
         Me.PageFunctions.Controls.Add(Me.DAXFunctionSource)
     End Sub
 
-    ' The status bar and ribbon follow the loaded editor (called by the constructors).
+    ' The function list, status bar and ribbon follow the loaded editor (called by the constructors).
     Private Sub DAXOnLoad()
+        Me.LoadScripts()
         Me.SetStatusBarMenus()
         Me.InitialiseRibbon()
     End Sub

@@ -1,0 +1,55 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The editors and dialogs the Solutions explorer opens on a data source (SolutionSource: New ... Editor, Segmentation,
+''' Rank Analysis, Edit), made on the ADOMD stand-in's sample cube and shown over the main window. Some constructors are
+''' Friend, so all are reached the same way, by reflection on (IPowerPanel, DataSource).
+''' </summary>
+Public Class EditorsTests
+    Implements IDisposable
+
+    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "EditorsTests" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mvarWindow.Dispose()
+        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
+    End Sub
+
+    Private Function SampleSource() As DataSource
+        Directory.CreateDirectory(mvarDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
+        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+    End Function
+
+    <Theory>
+    <InlineData("Cydalio.ClearView.PowerMDXEditor")>
+    <InlineData("Cydalio.ClearView.PowerDAXEditor")>
+    <InlineData("Cydalio.ClearView.PowerSQLEditor")>
+    <InlineData("Cydalio.ClearView.PowerSegmentation")>
+    <InlineData("Cydalio.ClearView.DialogDesignRankAnalysis")>
+    <InlineData("Cydalio.ClearView.FormChangeDataSource")>
+    Public Sub OpensOnADataSource(ByVal MyTypeName As String)
+        Dim MyType As Type = GetType(PowerPanels).Assembly.GetType(MyTypeName, True)
+        Dim MyNew As ConstructorInfo = MyType.GetConstructor(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing,
+            New Type() {GetType(IPowerPanel).MakeByRefType(), GetType(DataSource)}, Nothing)
+        If MyNew Is Nothing Then
+            MyNew = MyType.GetConstructor(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing,
+                New Type() {GetType(IPowerPanel).MakeByRefType(), GetType(DataSource).MakeByRefType()}, Nothing)
+        End If
+        Assert.NotNull(MyNew)
+        Using MyForm As Form = CType(MyNew.Invoke(New Object() {CType(mvarWindow, IPowerPanel), SampleSource()}), Form)
+            MyForm.Show()
+            Application.DoEvents()
+            Assert.True(MyForm.Visible)
+            MyForm.Hide()
+        End Using
+    End Sub
+
+End Class
