@@ -1,3 +1,4 @@
+' Left out (README): PrepareRangeGrid, whose only caller is PivotTableWindow.44 (left out).
 Imports Cydalio.Common
 Imports Cydalio.Win.OLAP
 Imports C1.Win.C1FlexGrid

@@ -1,3 +1,4 @@
+' Left out (README): an older DAX editor (PowerDAXEditor is the built one): nothing that builds creates it.
 #Region "   Imports   "
 Imports System.ComponentModel
 Imports System.Drawing.Printing

@@ -1,3 +1,4 @@
+' Left out (README): an older DAX editor (PowerDAXEditor is the built one): nothing that builds creates it.
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1Command
 

@@ -1,3 +1,4 @@
+' Left out (README): an older DAX editor (PowerDAXEditor is the built one): nothing that builds creates it.
 Imports C1.Win
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1InputPanel

@@ -1,3 +1,4 @@
+' Left out (README): a graph series dialog: nothing that builds creates it.
 Imports Cydalio.Common
 Imports Cydalio.Common.Command.Windows
 Imports Cydalio.Common.Constants

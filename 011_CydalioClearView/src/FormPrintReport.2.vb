@@ -1,3 +1,4 @@
+' Left out (README): the print dialog: called only by pieces that are themselves left out.
 Partial Public Class FormPrintReport
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 

@@ -1,3 +1,4 @@
+' Left out (README): the print dialog: called only by pieces that are themselves left out.
 Imports Microsoft.Win32
 Imports System.Drawing.Imaging
 Imports System.Drawing.Printing

@@ -1,3 +1,4 @@
+' Left out (README): the print dialog: called only by pieces that are themselves left out.
 Imports C1.Win.C1Preview
 
 Partial Public Class FormPrintReport

@@ -1,3 +1,4 @@
+' Left out (README): the print dialog: called only by pieces that are themselves left out.
 Imports Cydalio.Win.OLAP.Source
 
 Partial Public Class FormPrintReport

@@ -1,3 +1,4 @@
+' Left out (README): a second graph style explorer (GraphStyleSource is the built one, in GraphStylesExplorer): nothing that builds creates it.
 Partial Public Class GraphStyleSource2
     Inherits System.Windows.Forms.UserControl
 

@@ -1,3 +1,4 @@
+' Left out (README): a second graph style explorer (GraphStyleSource is the built one, in GraphStylesExplorer): nothing that builds creates it.
 Imports C1.Win.C1Chart
 Imports Cydalio.Win.Common
 

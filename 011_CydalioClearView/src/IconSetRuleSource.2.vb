@@ -1,3 +1,4 @@
+' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
 Imports Cydalio.Olap.Data
 Imports C1.Win.C1InputPanel
 

@@ -1,3 +1,4 @@
+' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
 Partial Public Class IconSetRuleSource
     Inherits System.Windows.Forms.UserControl
 

@@ -1,3 +1,4 @@
+' Left out (README): an older MDX designer (PowerMDXDesigner is the built one): nothing that builds creates it.
 Imports Cydalio.Olap.Data
 Imports Cydalio.OlapParser
 Imports Cydalio.Olap.MdX

@@ -1,3 +1,4 @@
+' Left out (README): an older MDX designer (PowerMDXDesigner is the built one): nothing that builds creates it.
 Imports Cydalio.Win.OLAP.PivotTablePanel
 Imports Cydalio.Win.OLAP.Source
 Imports Cydalio.Win.OLAP.QueryHandling

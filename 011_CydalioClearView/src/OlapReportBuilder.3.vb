@@ -1,3 +1,4 @@
+' Left out (README): an older MDX designer (PowerMDXDesigner is the built one): nothing that builds creates it.
 Imports System.Windows.Forms
 Imports Cydalio.Common
 Imports Cydalio.Common.Utilities

@@ -1,3 +1,4 @@
+' Left out (README): an older MDX designer (PowerMDXDesigner is the built one): nothing that builds creates it.
 Imports C1.Win.C1Chart
 Imports C1.Win.C1Command
 Imports C1.Win.C1Ribbon

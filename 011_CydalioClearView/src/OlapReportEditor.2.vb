@@ -1,3 +1,4 @@
+' Left out (README): an older MDX editor (PowerMDXEditor is the built one): nothing that builds creates it.
 Imports C1.C1Excel
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1FlexGrid

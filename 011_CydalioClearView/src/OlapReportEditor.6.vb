@@ -1,3 +1,4 @@
+' Left out (README): an older MDX editor (PowerMDXEditor is the built one): nothing that builds creates it.
 Imports Cydalio.Common
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Win.Controls

@@ -1,3 +1,4 @@
+' Left out (README): the older single-table window (PowerWindow and PowerPanels replaced it): nothing that builds creates it.
 Option Explicit On
 Imports PowerPanels
 Imports Lormetro.Core.net2

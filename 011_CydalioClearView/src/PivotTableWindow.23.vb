@@ -1,3 +1,4 @@
+' Left out (README): the older single-table window (PowerWindow and PowerPanels replaced it): nothing that builds creates it.
 Imports Cydalio.Connectors, Cydalio.Connectors.Olap, System.IO
 Imports Cydalio.Olap.Data, C1.Win.C1Ribbon, System.Text
 Imports Cydalio.Common, Cydalio.Win.Controls, System.Runtime.InteropServices

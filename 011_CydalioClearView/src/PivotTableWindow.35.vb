@@ -1,3 +1,4 @@
+' Left out (README): the older single-table window (PowerWindow and PowerPanels replaced it): nothing that builds creates it.
 Partial Public Class PivotTableWindow
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IStatusBar

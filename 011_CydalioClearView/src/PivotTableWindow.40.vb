@@ -1,3 +1,4 @@
+' Left out (README): the older single-table window (PowerWindow and PowerPanels replaced it): nothing that builds creates it.
 Imports C1.Win.C1Ribbon
 
 Partial Public Class PivotTableWindow

@@ -1,3 +1,4 @@
+' Left out (README): the older single-table window (PowerWindow and PowerPanels replaced it): nothing that builds creates it.
 Partial Class PivotTableWindow
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, Cydalio.Win.OLAP.IDistributionAnalysisEvents, Cydalio.Win.OLAP.IPivotTableEvents, Cydalio.Common.IColorSchema, Cydalio.Common.ILocalization, IStatusBar, Cydalio.Common.ISuperToolTip, Cydalio.Common.IImageList

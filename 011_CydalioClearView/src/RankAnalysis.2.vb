@@ -1,3 +1,4 @@
+' Left out (README): the rank analysis form (the Solutions explorer opens DialogDesignRankAnalysis): nothing that builds creates it.
 Imports C1.C1Excel
 Imports C1.Win
 Imports C1.Win.C1Command

@@ -1,3 +1,4 @@
+' Left out (README): the rank analysis form (the Solutions explorer opens DialogDesignRankAnalysis): nothing that builds creates it.
 Imports Cydalio.Win.Connection
 Imports Cydalio.Connectors
 Imports Cydalio.Connectors.Olap

@@ -1,3 +1,4 @@
+' Left out (README): the rank analysis form (the Solutions explorer opens DialogDesignRankAnalysis): nothing that builds creates it.
 Partial Class RankAnalysis
     Inherits C1.Win.C1Ribbon.C1RibbonForm
 

@@ -1,3 +1,4 @@
+' Left out (README): the rank analysis form (the Solutions explorer opens DialogDesignRankAnalysis): nothing that builds creates it.
 Imports System.ComponentModel
 Imports Cydalio.Win.Controls
 Imports Cydalio.Win.OLAP

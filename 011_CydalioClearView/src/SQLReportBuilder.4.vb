@@ -1,3 +1,4 @@
+' Left out (README): an older SQL editor (PowerSQLEditor is the built one): nothing that builds creates it.
 Imports Cydalio.DBServer
 Imports Cydalio.Common
 Imports Cydalio.Win.SQL

@@ -1,3 +1,4 @@
+' Left out (README): an older SQL editor (PowerSQLEditor is the built one): nothing that builds creates it.
 Partial Class SQLReportBuilder
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements Cydalio.Common.ISuperToolTip, Cydalio.Common.IColorSchema, Cydalio.Win.OLAP.ISQLTableEvents, Cydalio.Common.IImageList, IStatusBar

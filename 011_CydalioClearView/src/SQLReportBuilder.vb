@@ -1,3 +1,4 @@
+' Left out (README): an older SQL editor (PowerSQLEditor is the built one): nothing that builds creates it.
 Imports System.ComponentModel
 Imports C1.C1Report
 Imports C1.Win.C1FlexGrid

@@ -1,3 +1,4 @@
+' Left out (README): an older segmentation designer (PowerSegmentation is the built one): nothing that builds creates it.
 Imports C1.C1Excel
 Imports C1.Win.C1Report
 Imports Cydalio.ClearView.Temp

@@ -1,3 +1,4 @@
+' Left out (README): an older segmentation designer (PowerSegmentation is the built one): nothing that builds creates it.
 Imports Cydalio.Common
 Imports Cydalio.Win.Connection
 Imports Cydalio.Win.Controls

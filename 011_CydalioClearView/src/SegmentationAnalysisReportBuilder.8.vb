@@ -1,3 +1,4 @@
+' Left out (README): an older segmentation designer (PowerSegmentation is the built one): nothing that builds creates it.
 #Region "Namespace Imports"
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1FlexGrid

@@ -1,3 +1,4 @@
+' Left out (README): an older segmentation designer (PowerSegmentation is the built one): nothing that builds creates it.
 Partial Class SegmentationAnalysisReportBuilder
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents, IStatusBar, IDesignOlapReport, Cydalio.Common.ISuperToolTip, Cydalio.Common.ILocalization, Cydalio.Common.IColorSchema, Cydalio.Common.IImageList

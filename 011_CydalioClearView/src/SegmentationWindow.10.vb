@@ -1,3 +1,4 @@
+' Left out (README): a segmentation window of another design (PowerSegmentation is the built one): nothing that builds creates it.
 #Region " Imports "
 
 Imports PowerPanels.Repositories

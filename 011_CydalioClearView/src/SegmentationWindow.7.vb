@@ -1,3 +1,4 @@
+' Left out (README): a segmentation window of another design (PowerSegmentation is the built one): nothing that builds creates it.
 Imports C1.Win.C1Report
 Imports Cydalio.Solutions
 Imports Cydalio.Common.Analysis
