@@ -102,7 +102,10 @@ Partial Public MustInherit Class CVReportSheet
     End Function
 
     Private Sub ShowOnCurrentPanel(ByVal MyControl As Control)
-        Dim MyPanel As SmartPanel = Me.CurrentPanel
+        Me.ShowOnPanel(Me.CurrentPanel, MyControl)
+    End Sub
+
+    Private Sub ShowOnPanel(ByVal MyPanel As SmartPanel, ByVal MyControl As Control)
         If MyControl Is Nothing OrElse MyPanel Is Nothing Then Exit Sub
         If TypeOf MyControl Is IColorSchema Then CType(MyControl, IColorSchema).ColorSchema = Me.ColorSchema
         MyControl.Dock = DockStyle.Fill

@@ -132,6 +132,7 @@ Partial Public MustInherit Class CVReportSheet
         ' This is reached only when the definition has at least one group, because the early
         ' exits above skip it.
         Me.OrganizeChartsPanels()
+        Me.AddPanelSources()
 
     End Sub
     Protected Overridable Sub AddPanels(ByVal MyViewer As SmartPanelViewer)

@@ -100,6 +100,31 @@ Public Class ReportSheetTests
         End Using
     End Sub
 
+    ' A sheet made from its sheet type fills each panel with the query its panel type holds, on the
+    ' panel type's data source, and runs it there.
+    <Fact>
+    Public Sub APanelOfTheSheetTypeIsFilledWithItsQueryAndRun()
+        Dim MyDirectory As String = Path.Combine(Path.GetTempPath(), "PanelSource" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(MyDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), MyDirectory)
+        Dim MySource As New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+        Dim MyPanelType As New ReportPanelType(QueryTypeEnum.MDXQuery, New Cydalio.OlapParser.ParserBuilder(MySource.Cube), "Sales")
+        MyPanelType.DataSource = MySource
+        Dim MyGroup As New ReportGroupType("Top")
+        MyGroup.ReportPanelTypes.Add(MyPanelType)
+        Dim MySheetType As New ReportSheetType("Overview", Nothing)
+        MySheetType.ReportGroupTypes.Add(MyGroup)
+        Using MySheet As New PlainSheet(MySheetType)
+            MySheet.InitialiseControls()
+
+            Dim MyPanel As SmartPanel = CType(MySheet.MainPanel.SmartPanelGroups(0), SmartPanelViewer).SmartPanels(0)
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = Assert.IsAssignableFrom(Of Cydalio.Win.OLAP.PivotTable)(MyPanel.Controls(0))
+            Assert.Same(MySource, MyTable.QueryDataSource)
+            Assert.Same(MyPanel, MySheet.ExecutedPanel)
+        End Using
+        Directory.Delete(MyDirectory, True)
+    End Sub
+
     Private Shared Function NewGroup(ByVal MyName As String, ParamArray MyPanels As String()) As ReportGroupType
         Dim MyGroup As New ReportGroupType(MyName)
         For Each MyPanel In MyPanels

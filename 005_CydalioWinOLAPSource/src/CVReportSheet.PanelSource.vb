@@ -1,0 +1,58 @@
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+
+''' <summary>
+''' A sheet made from its ReportSheetType (a report file opened, a query executed as a document)
+''' holds in each panel's Tag the ReportPanelType whose Tag is the panel's query: a parser builder
+''' or pivot data (a pivot table), SAData (a segmentation), RSData (a rank trend table), SQLData or
+''' DAXData (a SQL or DAX table). Each panel gets that query, made by the factory the Insert
+''' members use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
+''' did this work over another object model and are left out.
+''' </summary>
+Partial Public MustInherit Class CVReportSheet
+
+    Protected Overridable Sub AddPanelSources()
+        For Each MyViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+            If MyViewer Is Nothing OrElse MyViewer.SmartPanels Is Nothing Then Continue For
+            For Each MyPanel As SmartPanel In MyViewer.SmartPanels
+                AddPanelSource(MyPanel)
+            Next
+        Next
+    End Sub
+
+    ' The data source is the panel type's own, else the document's data source of the query's cube.
+    Protected Overridable Sub AddPanelSource(ByRef MySmartPanel As SmartPanel)
+        If MySmartPanel Is Nothing OrElse Not TypeOf MySmartPanel.Tag Is ReportPanelType Then Exit Sub
+        Dim MyData As Object = CType(MySmartPanel.Tag, ReportPanelType).Tag
+        Dim MyDataSource As DataSource = TryCast(CType(MySmartPanel.Tag, ReportPanelType).DataSource, DataSource)
+        Dim MyControl As Control = Nothing
+        Select Case True
+            Case TypeOf MyData Is Cydalio.OlapParser.ParserBuilder
+                Dim MyBuilder As Cydalio.OlapParser.ParserBuilder = CType(MyData, Cydalio.OlapParser.ParserBuilder)
+                If MyDataSource Is Nothing Then MyDataSource = Me.GetDataSource(MyBuilder.Cube)
+                If MyDataSource IsNot Nothing Then MyControl = AdomdPivotTable.CreateInstance(MyDataSource, MyBuilder)
+            Case TypeOf MyData Is Cydalio.Olap.Data.PivotData
+                Dim MyPivotData As Cydalio.Olap.Data.PivotData = CType(MyData, Cydalio.Olap.Data.PivotData)
+                If MyDataSource Is Nothing Then MyDataSource = Me.GetDataSource(MyPivotData.Cube)
+                If MyDataSource IsNot Nothing Then MyControl = AdomdPivotTable.CreateInstance(MyDataSource, MyPivotData)
+            Case TypeOf MyData Is Cydalio.BIAnalysis.Segmentation.SAData
+                Dim MySAData As Cydalio.BIAnalysis.Segmentation.SAData = CType(MyData, Cydalio.BIAnalysis.Segmentation.SAData)
+                If MySAData.DataSource IsNot Nothing Then MyDataSource = MySAData.DataSource
+                If MyDataSource Is Nothing Then MyDataSource = Me.GetDataSource(Nothing)
+                If MyDataSource IsNot Nothing Then MyControl = Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl.CreateInstance(MyDataSource, MySAData)
+            Case TypeOf MyData Is Cydalio.BIAnalysis.RankStability.RSData
+                Dim MyRSData As Cydalio.BIAnalysis.RankStability.RSData = CType(MyData, Cydalio.BIAnalysis.RankStability.RSData)
+                If MyRSData.DataSource IsNot Nothing Then MyControl = AdomdRankTrendTable.CreateInstance(MyRSData.DataSource, MyRSData, QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand)
+            Case TypeOf MyData Is SQLData
+                Dim MySQLData As SQLData = CType(MyData, SQLData)
+                If MySQLData.DataSource IsNot Nothing Then MyDataSource = MySQLData.DataSource
+                If MyDataSource IsNot Nothing Then MyControl = New SQLTable(MyDataSource, MySQLData.Query, MyDataSource.DatabaseName)
+            Case TypeOf MyData Is DAXData
+                Dim MyDAXData As DAXData = CType(MyData, DAXData)
+                If MyDAXData.DataSource IsNot Nothing Then MyDataSource = MyDAXData.DataSource
+                If MyDataSource IsNot Nothing Then MyControl = AdomdDAXTable.CreateInstance(MyDataSource, MyDAXData.Query)
+        End Select
+        Me.ShowOnPanel(MySmartPanel, MyControl)
+    End Sub
+
+End Class
