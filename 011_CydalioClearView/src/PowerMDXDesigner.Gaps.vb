@@ -236,7 +236,9 @@ Partial Public Class PowerMDXDesigner
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", mvarDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
-        MyGroup.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.MDXQuery, Me.ParserBuilder.Clone(False), MySolutionFile.Name))
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, Me.ParserBuilder.Clone(False), MySolutionFile.Name)
+        MyPanel.DataSource = mvarDataSource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
         CType(mvarCaller, IExecuteDocuments).Execute(MySheets, MySolutionFile.Name, True)

@@ -270,6 +270,7 @@ Partial Public Class PowerPanels
       ' The report holds one sheet with one group and one OLAP panel, all bound to the active
       ' pivot's ID.
       Dim r1 As New ReportPanelType(QueryTypeEnum.MDXQuery, myPivot.PivotData, "PowerPanel 1", QueryUsageMode.Pivot)
+      r1.DataSource = myPivot.QueryDataSource
 
       rGroup.ReportPanelTypes.Add(r1)
       SheetType.ReportGroupTypes.Add(rGroup)

@@ -159,6 +159,7 @@ Partial Public Class SolutionSource
 
             MyGroup = New ReportGroupType("Group 1")
             MyReportPanel = New ReportPanelType(QueryTypeEnum.MDX, MyPivotData, "PowerPanel 1", QueryUsageMode.Normal)
+            MyReportPanel.DataSource = MyDataSource
 
             MyGroup.ReportPanelTypes.Add(MyReportPanel)
             MyWorksheet.ReportGroupTypes.Add(MyGroup)

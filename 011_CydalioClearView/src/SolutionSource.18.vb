@@ -59,6 +59,7 @@ Partial Public Class SolutionSource
         Dim MyGroup As New ReportGroupType("Group 1")
         ' Each run builds one sheet holding one group holding one panel, with fixed names.
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.Segmentation, MySegmentation, "PowerPanel 1", QueryUsageMode.Normal)
+        MyPanel.DataSource = MyDataSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
@@ -151,6 +152,7 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankStabilityQuery, MyRankAnalysis, "PowerPanel 1", QueryUsageMode.Normal)
+        MyPanel.DataSource = MyDataSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
@@ -193,6 +195,7 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, Parser, "PowerPanel 1", QueryUsageMode.Normal)
+        MyPanel.DataSource = MyDataSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)
@@ -209,6 +212,7 @@ Partial Public Class SolutionSource
         Dim MySheet As New ReportSheetType("Sheet 1", MyDataSource.ConnectionString)
         Dim MyGroup As New ReportGroupType("Group 1")
         Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyDataSource, "PowerPanel 1", QueryUsageMode.Normal)
+        MyPanel.DataSource = MyDataSource
         MyGroup.ReportPanelTypes.Add(MyPanel)
         MySheet.ReportGroupTypes.Add(MyGroup)
         MySheets.Add(MySheet)

@@ -1,0 +1,61 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' A report of one sheet, one group and one OLAP panel (as the Solutions explorer's new OLAP query and the MDX designer's
+''' Save make it: the panel type holds the query and its data source), executed in the main window on the sample cube:
+''' its panel shows a pivot table.
+''' </summary>
+Public Class ReportTests
+    Implements IDisposable
+
+    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "ReportTests" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mvarWindow.Hide()
+        mvarWindow.Dispose()
+        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
+    End Sub
+
+    Private Function SampleSource() As DataSource
+        Directory.CreateDirectory(mvarDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
+        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+    End Function
+
+    <Fact>
+    Public Sub ExecuteOpensAReportOfOneOlapPanel()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyBuilder As New Cydalio.OlapParser.ParserBuilder(MySource.Cube)
+        MyBuilder.ColumnParser.AddParserObject(New Cydalio.OlapParser.ParserObject(CObj(MySource.Cube.Measures(0))))
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyBuilder, "PowerPanel 1")
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        Application.DoEvents()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        For i As Integer = 1 To 200
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+        Dim MyTables As New List(Of Control)
+        Dim MyStack As New Stack(Of Control)({mvarWindow})
+        While MyStack.Count > 0
+            Dim c = MyStack.Pop()
+            If TypeOf c Is Cydalio.Win.OLAP.PivotTable Then MyTables.Add(c)
+            For Each k As Control In c.Controls : MyStack.Push(k) : Next
+        End While
+        Assert.NotEmpty(MyTables)
+    End Sub
+End Class
