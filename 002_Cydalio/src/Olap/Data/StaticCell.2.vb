@@ -88,7 +88,7 @@ Namespace Olap.Data
             Dim Subtrahend As Object = Nothing
             Dim Minuend As Object = Nothing
 
-            If Not Me.CV Is Nothing Then Subtrahend = Me.CV
+            If Not Me.StaticCell2.CV Is Nothing Then Subtrahend = Me.StaticCell2.CV
             If Not Me.CV Is Nothing Then Minuend = Me.CV
 
             Select Case True
