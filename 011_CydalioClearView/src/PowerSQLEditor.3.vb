@@ -43,7 +43,7 @@ Partial Public Class PowerSQLEditor
 
 
         ' Needs mvarCaller assigned above.
-        Me.VisualStyle = GetVisualStyle(mvarCaller.ColorSchema)
+        Me.VisualStyle = PPCommonRoutines.FormSkin(mvarCaller.ColorSchema)
 
         Call InitialiseRibbon()
 
@@ -85,7 +85,7 @@ Partial Public Class PowerSQLEditor
         mvarIsNew = True
 
 
-        Me.VisualStyle = GetVisualStyle(mvarCaller.ColorSchema)
+        Me.VisualStyle = PPCommonRoutines.FormSkin(mvarCaller.ColorSchema)
 
         Call InitialiseRibbon()
 

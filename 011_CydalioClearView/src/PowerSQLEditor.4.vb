@@ -31,7 +31,7 @@ Partial Public Class PowerSQLEditor
     Me.mvarIsNew = True
     Me.KeyPreview = True
     ' This needs mvarCaller, so it must follow the assignment above.
-    Me.VisualStyle = GetVisualStyle(Me.mvarCaller.ColorSchema)
+    Me.VisualStyle = PPCommonRoutines.FormSkin(Me.mvarCaller.ColorSchema)
     Me.ClearDatabaseMenu()
     Me.MdxEditor.ActiveTextAreaControl.TextArea.AllowDrop = True
     AddHandler Me.MdxEditor.ActiveTextAreaControl.TextArea.DragOver, AddressOf OnMdxEditorDragOver

@@ -33,19 +33,6 @@ Partial Public Class PowerSQLEditor
         Me.RSBSelectedDB.Tag = Nothing
     End Sub
 
-    ' The main window's visual style for a colour schema.
-    Private Shared Function GetVisualStyle(ByVal MyColorSchema As ColorSchemaEnum) As C1.Win.C1Ribbon.VisualStyle
-        Select Case MyColorSchema
-            Case ColorSchemaEnum.Office2007Black : Return C1.Win.C1Ribbon.VisualStyle.Office2007Black
-            Case ColorSchemaEnum.Office2007Silver : Return C1.Win.C1Ribbon.VisualStyle.Office2007Silver
-            Case ColorSchemaEnum.Office2010Black : Return C1.Win.C1Ribbon.VisualStyle.Office2010Black
-            Case ColorSchemaEnum.Office2010Blue : Return C1.Win.C1Ribbon.VisualStyle.Office2010Blue
-            Case ColorSchemaEnum.Office2010Silver : Return C1.Win.C1Ribbon.VisualStyle.Office2010Silver
-            Case ColorSchemaEnum.Windows7 : Return C1.Win.C1Ribbon.VisualStyle.Windows7
-            Case Else : Return C1.Win.C1Ribbon.VisualStyle.Office2007Blue
-        End Select
-    End Function
-
     ' A database object dropped from the object explorer (the kind OnMdxEditorDragOver accepted) goes into the SQL by name.
     Private Sub OnMdxEditorDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If String.IsNullOrEmpty(mvarDragItem) Then Exit Sub
