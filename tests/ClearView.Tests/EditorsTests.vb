@@ -12,21 +12,7 @@ Imports Xunit
 ''' Friend, so all are reached the same way, by reflection on (IPowerPanel, DataSource).
 ''' </summary>
 Public Class EditorsTests
-    Implements IDisposable
-
-    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "EditorsTests" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mvarWindow.Dispose()
-        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
-    End Sub
-
-    Private Function SampleSource() As DataSource
-        Directory.CreateDirectory(mvarDirectory)
-        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
-        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
-    End Function
+    Inherits SampleWindowTests
 
     <Theory>
     <InlineData("Cydalio.ClearView.PowerMDXEditor")>

@@ -11,30 +11,7 @@ Imports Xunit
 ''' places the cube browsers and the data and function lists in its panels, and builds its query from what the lists hold.
 ''' </summary>
 Public Class PowerMDXDesignerTests
-    Implements IDisposable
-
-    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "PowerMDXDesignerTests" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mvarWindow.Dispose()
-        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
-    End Sub
-
-    Private Function SampleSource() As DataSource
-        Directory.CreateDirectory(mvarDirectory)
-        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
-        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
-    End Function
-
-    Private Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
-        Dim MyFound As New List(Of T)
-        For Each MyChild As Control In MyParent.Controls
-            If TypeOf MyChild Is T Then MyFound.Add(CType(MyChild, T))
-            MyFound.AddRange(FindAll(Of T)(MyChild))
-        Next
-        Return MyFound
-    End Function
+    Inherits SampleWindowTests
 
     <Fact>
     Public Sub ShowsTheCubeAndBuildsTheQueryFromItsLists()

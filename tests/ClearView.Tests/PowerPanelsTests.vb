@@ -11,15 +11,6 @@ Imports Xunit
 ''' </summary>
 Public Class PowerPanelsTests
 
-    Private Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
-        Dim MyFound As New List(Of T)
-        For Each MyChild As Control In MyParent.Controls
-            If TypeOf MyChild Is T Then MyFound.Add(CType(MyChild, T))
-            MyFound.AddRange(FindAll(Of T)(MyChild))
-        Next
-        Return MyFound
-    End Function
-
     <Fact>
     Public Sub CreateInstanceShowsRibbonTabsAndExplorers()
         Dim MyWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
@@ -29,17 +20,17 @@ Public Class PowerPanelsTests
             Assert.True(MyWindow.Visible)
             Assert.Equal("PowerPanels", MyWindow.Text)
 
-            Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(MyWindow).Single()
+            Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = SampleWindowTests.FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(MyWindow).Single()
             Dim MyTabs As List(Of String) = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Select(Function(t) t.Text).ToList()
             Assert.Contains("Home", MyTabs)
             Assert.Contains("Start Page", MyTabs)
             Assert.Contains("Pivot Table", MyTabs)
             Assert.Contains("SQL Table", MyTabs)
 
-            Assert.Single(FindAll(Of SolutionSource)(MyWindow))
-            Assert.Single(FindAll(Of RepositorySource)(MyWindow))
-            Assert.Single(FindAll(Of RSSource)(MyWindow))
-            Assert.True(FindAll(Of SolutionSource)(MyWindow).Single().Visible)
+            Assert.Single(SampleWindowTests.FindAll(Of SolutionSource)(MyWindow))
+            Assert.Single(SampleWindowTests.FindAll(Of RepositorySource)(MyWindow))
+            Assert.Single(SampleWindowTests.FindAll(Of RSSource)(MyWindow))
+            Assert.True(SampleWindowTests.FindAll(Of SolutionSource)(MyWindow).Single().Visible)
         Finally
             MyWindow.Hide()
             MyWindow.Dispose()
@@ -55,7 +46,7 @@ Public Class PowerPanelsTests
                 MyReport.Show()
                 Application.DoEvents()
                 Assert.True(MyReport.Visible)
-                Assert.NotEmpty(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(MyReport))
+                Assert.NotEmpty(SampleWindowTests.FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(MyReport))
             Finally
                 MyReport.Hide()
                 MyReport.Dispose()

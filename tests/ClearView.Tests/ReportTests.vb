@@ -12,22 +12,7 @@ Imports Xunit
 ''' its panel shows a pivot table.
 ''' </summary>
 Public Class ReportTests
-    Implements IDisposable
-
-    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), "ReportTests" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mvarWindow.Hide()
-        mvarWindow.Dispose()
-        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
-    End Sub
-
-    Private Function SampleSource() As DataSource
-        Directory.CreateDirectory(mvarDirectory)
-        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
-        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
-    End Function
+    Inherits SampleWindowTests
 
     <Fact>
     Public Sub ExecuteOpensAReportOfOneOlapPanel()

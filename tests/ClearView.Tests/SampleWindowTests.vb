@@ -1,0 +1,39 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Constants
+Imports Cydalio.Solutions
+
+''' <summary>
+''' What the tests that open the window's editors and reports share: the main window as ModuleMain.Start makes it once
+''' the licence check has passed, a data source on the ADOMD stand-in's sample cube (SampleCube.xml) in a solution of its
+''' own folder, and the search of a control's children by type.
+''' </summary>
+Public MustInherit Class SampleWindowTests
+    Implements IDisposable
+
+    Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), Me.GetType.Name & Guid.NewGuid.ToString("N"))
+    Protected ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mvarWindow.Hide()
+        mvarWindow.Dispose()
+        If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)
+    End Sub
+
+    Protected Function SampleSource() As DataSource
+        Directory.CreateDirectory(mvarDirectory)
+        Dim MySolution As New Solution(New SolutionClient(), mvarDirectory)
+        Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+    End Function
+
+    Friend Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
+        Dim MyFound As New List(Of T)
+        For Each MyChild As Control In MyParent.Controls
+            If TypeOf MyChild Is T Then MyFound.Add(CType(MyChild, T))
+            MyFound.AddRange(FindAll(Of T)(MyChild))
+        Next
+        Return MyFound
+    End Function
+
+End Class
