@@ -13,13 +13,11 @@ Partial Public Class AdomdPivotTable
         ' Any exception ends the method silently, with no sort applied.
         Try
 
-            ' Statistics are built and applied only when missing, so existing statistics are
+            ' Statistics are built only when missing, so existing statistics are
             ' reused.
             If MyPivotMeasure.DescriptiveStatistics Is Nothing Then
 
                 PrepareDescriptiveStatistics(MyPivotMeasure)
-
-                MyPivotMeasure.ApplyStatistics()
 
             End If
 
@@ -27,8 +25,8 @@ Partial Public Class AdomdPivotTable
             ' error later leaves the list holding only the cells collected so far.
             MyException.ExceptionCells.Clear()
 
-            Dim FirstColumn As Integer = Me.FirstDataColumn
-            Dim FirstRow As Integer = Me.FirstDataRow
+            Dim FirstColumn As Integer = mvarStartColumn
+            Dim FirstRow As Integer = mvarStartRow
             Dim PMeasureItem As PivotMeasure, CalculatedValue As Object
             Dim PException As AdomdExceptionCell
             Dim PMeasureItemInRow As PivotMeasure
@@ -39,27 +37,27 @@ Partial Public Class AdomdPivotTable
 
                 ' Columns are scanned outermost, so unsorted cells come in column-then-row
                 ' order.
-                For IColumn = FirstColumn To Me.Columns.Count - 1
+                For IColumn = FirstColumn To Me.Cols.Count - 1
 
                     For IRow = FirstRow To Me.Rows.Count - 1
 
-                        PMeasureItem = CType(Me.GetCellMeasure(IRow, IColumn), PivotMeasure)
+                        PMeasureItem = CType(Me.GetPivotMeasure(IRow, IColumn), PivotMeasure)
 
                         ' Cells match by measure name with an ordinal, case-sensitive
                         ' comparison, not by object identity.
                         If PMeasureItem IsNot Nothing AndAlso String.Equals(PMeasureItem.Name, MyPivotMeasure.Name) Then
 
-                            CalculatedValue = Me.GetCell(IRow, IColumn).Value
+                            CalculatedValue = Me.GetCellValue(IRow, IColumn)
 
-                            ' Emptiness is judged on the grid cell's raw Value, while the
-                            ' stored value comes from GetCellValue.
+                            ' Emptiness is judged on the cell's value, which is also the
+                            ' stored value.
                             If CalculatedValue IsNot Nothing Then
 
                                 PException = New AdomdExceptionCell(IRow, IColumn)
 
                                 PException.Value = Me.GetCellValue(IRow, IColumn)
 
-                                PException.Text = Me.GetCellText(IRow, IColumn)
+                                PException.Caption = Me.GetDataDisplay(IRow, IColumn)
 
                                 MyException.ExceptionCells.Add(PException)
 
@@ -73,11 +71,11 @@ Partial Public Class AdomdPivotTable
 
             Else
 
-                For IColumn = FirstColumn To Me.Columns.Count - 1
+                For IColumn = FirstColumn To Me.Cols.Count - 1
 
                     For IRow = FirstRow To Me.Rows.Count - 1
 
-                        PMeasureItemInRow = CType(Me.GetCellMeasure(IRow, IColumn), PivotMeasure)
+                        PMeasureItemInRow = CType(Me.GetPivotMeasure(IRow, IColumn), PivotMeasure)
 
                         If PMeasureItemInRow IsNot Nothing AndAlso String.Equals(PMeasureItemInRow.Name, MyPivotMeasure.Name) Then
 
@@ -85,7 +83,7 @@ Partial Public Class AdomdPivotTable
 
                             PExceptionCell.Value = Me.GetCellValue(IRow, IColumn)
 
-                            PExceptionCell.Text = Me.GetCellText(IRow, IColumn)
+                            PExceptionCell.Caption = Me.GetDataDisplay(IRow, IColumn)
 
                             MyException.ExceptionCells.Add(PExceptionCell)
 

@@ -38,16 +38,13 @@ Partial Public Class AdomdPivotTable
         End If
 
         ' A cell with no measure has nowhere to store the rule, so nothing is added.
-        If mAdomdPivotCell.MyPivotCellsMeasure Is Nothing Then
+        If mAdomdPivotCell.PivotMeasure Is Nothing Then
             Exit Sub
         Else
-            mNewException = New PivotException(mAdomdPivotCell.MyPivotCellsMeasure.Name)
-            mNewException.Dimension = mAdomdPivotCell.MyPivotCellsMeasure.Dimension
+            mNewException = New PivotException(mAdomdPivotCell.PivotMeasure.Name)
         End If
 
-        mNewException.Inverse = False
-        mNewException.Connector = PivotExceptionConnector.GreaterOrEqual
-        mNewException.CubeName = Me.CubeName
+        mNewException.Connector = PivotExceptionConnector.GreaterThanOrEqual
         ' An alpha of 180 out of 255 keeps the green about 70% opaque, so the cell text still
         ' shows through.
         mNewException.BackColor = Color.FromArgb(180, Color.Green)
@@ -60,15 +57,15 @@ Partial Public Class AdomdPivotTable
         End If
 
         ' Each click adds one more rule, and nothing checks for an existing rule that matches.
-        mAdomdPivotCell.MyPivotCellsMeasure.Exceptions.Add(mNewException)
+        mAdomdPivotCell.PivotMeasure.PivotExceptions.Add(mNewException)
 
         ' Layout is suspended while the rules are drawn, so the control re-lays out only once.
         SuspendLayout()
-        DisplayExceptions(mAdomdPivotCell.MyPivotCellsMeasure, mNewException)
+        DisplayExceptions(mAdomdPivotCell.PivotMeasure, mNewException)
         ResumeLayout()
 
-        ' Listeners are told to reload only the rules, not to run the query again.
-        OnPropertyChanged(Me, PivotTableEvents.ReloadExceptionsOnly, mAdomdPivotCell.MyPivotCellsMeasure)
+        ' Listeners are told of the new rule; the query does not run again.
+        OnPropertyChanged(Me, PivotTableEvents.Exception_Added, mAdomdPivotCell.PivotMeasure)
 
     End Sub
 
@@ -103,18 +100,15 @@ Partial Public Class AdomdPivotTable
             Exit Sub
         End If
 
-        If mAdomdPivotCell.MyPivotCellsMeasure Is Nothing Then
+        If mAdomdPivotCell.PivotMeasure Is Nothing Then
             Exit Sub
         Else
-            mNewException = New PivotException(mAdomdPivotCell.MyPivotCellsMeasure.Name)
-            mNewException.Dimension = mAdomdPivotCell.MyPivotCellsMeasure.Dimension
+            mNewException = New PivotException(mAdomdPivotCell.PivotMeasure.Name)
 
         End If
 
-        mNewException.Inverse = False
         ' This mirrors the at-least handler, with LessOrEqual and a red highlight.
-        mNewException.Connector = PivotExceptionConnector.LessOrEqual
-        mNewException.CubeName = Me.CubeName
+        mNewException.Connector = PivotExceptionConnector.LessThanOrEqual
         mNewException.BackColor = Color.FromArgb(180, Color.Red)
         mNewException.ForeColor = Color.Black
 
@@ -122,13 +116,13 @@ Partial Public Class AdomdPivotTable
             mNewException.Value = Trim(mAdomdPivotCell.Cell.FormattedValue)
         End If
 
-        mAdomdPivotCell.MyPivotCellsMeasure.Exceptions.Add(mNewException)
+        mAdomdPivotCell.PivotMeasure.PivotExceptions.Add(mNewException)
 
         SuspendLayout()
-        DisplayExceptions(mAdomdPivotCell.MyPivotCellsMeasure, mNewException)
+        DisplayExceptions(mAdomdPivotCell.PivotMeasure, mNewException)
         ResumeLayout()
 
-        OnPropertyChanged(Me, PivotTableEvents.ReloadExceptionsOnly, mAdomdPivotCell.MyPivotCellsMeasure)
+        OnPropertyChanged(Me, PivotTableEvents.Exception_Added, mAdomdPivotCell.PivotMeasure)
 
     End Sub
 

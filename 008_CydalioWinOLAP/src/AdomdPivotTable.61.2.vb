@@ -27,18 +27,15 @@ Partial Public Class AdomdPivotTable
                         ' any other Tag, leaves the table unchanged.
                         If mymenu.Tag.GetType Is GetType(AdomdPivotCell) Then
                             PivCell = CType(mymenu.Tag, AdomdPivotCell)
-                            If PivCell.ItemValue Is Nothing Then
+                            If PivCell.PivotMeasure Is Nothing Then
                                 'this is a empty cell
                                 Exit Sub
                             Else
                                 'create a new exception
-                                Exception = New Cydalio.Olap.Data.PivotException(CType(PivCell.ItemValue.Caption, String))
-                                Exception.MeasureUniqueName = PivCell.ItemValue.UniqueName
-                                Exception.IsCustom = False
+                                Exception = New Cydalio.Olap.Data.PivotException(PivCell.PivotMeasure.Name)
                                 ' A menu rule always has exactly one connector and at most one
                                 ' value, taken from the clicked cell.
-                                Exception.AddConnector(Cydalio.Olap.Data.PivotExceptionConnector.Max)
-                                Exception.CubeName = Me.CubeName
+                                Exception.Connector = Cydalio.Olap.Data.PivotExceptionConnector.GreaterThan
                                 ' An alpha of 180 out of 255 makes the fill about 71% opaque,
                                 ' so the cell drawing still shows through the red.
                                 Exception.BackColor = Color.FromArgb(180, Color.Red)
@@ -46,20 +43,18 @@ Partial Public Class AdomdPivotTable
                                 ' When the cell has no value, the rule is still added, but
                                 ' with a connector and no value.
                                 If PivCell.Cell.Value IsNot Nothing Then
-                                    Exception.AddValue(CType(PivCell.Cell.Value, String))
+                                    Exception.Value = PivCell.Cell.Value
                                 End If
                                 ' Nothing checks for an equal rule already on this measure, so
                                 ' clicking the same item again adds a second rule.
-                                PivCell.ItemValue.Exceptions.Add(Exception)
-                                Me.UpdateExceptions()
-                                ' ItemValue must be a PivotMeasure here. The rule is already
-                                ' in the list when this cast runs.
-                                DisplayExceptions(CType(PivCell.ItemValue, PivotMeasure), Exception)
-                                Me.Redraw()
-                                ' Listeners are raised only after the rule is stored, the
-                                ' exceptions are updated and the table is redrawn, so they see
+                                PivCell.PivotMeasure.PivotExceptions.Add(Exception)
+                                ' The rule is already in the list when it is displayed.
+                                DisplayExceptions(PivCell.PivotMeasure, Exception)
+                                Me.Invalidate()
+                                ' Listeners are raised only after the rule is stored and
+                                ' displayed and the table is redrawn, so they see
                                 ' the new rule in place.
-                                OnPropertyChanged(Me, PivotTableEvents.CellChanged, PivCell.ItemValue)
+                                OnPropertyChanged(Me, PivotTableEvents.Exception_Added, PivCell.PivotMeasure)
                             End If
                         End If
                     End If
@@ -87,28 +82,23 @@ Partial Public Class AdomdPivotTable
                     If mymenu.Tag IsNot Nothing Then
                         If mymenu.Tag.GetType Is GetType(AdomdPivotCell) Then
                             PivCell = CType(mymenu.Tag, AdomdPivotCell)
-                            If PivCell.ItemValue Is Nothing Then
+                            If PivCell.PivotMeasure Is Nothing Then
                                 'this is a empty cell
                                 Exit Sub
                             Else
                                 'create a new exception
-                                Exception = New PivotException(CType(PivCell.ItemValue.Caption, String))
-                                Exception.MeasureUniqueName = PivCell.ItemValue.UniqueName
-                                Exception.IsCustom = False
-                                Exception.AddConnector(PivotExceptionConnector.Min)
-                                Exception.CubeName = Me.CubeName
+                                Exception = New PivotException(PivCell.PivotMeasure.Name)
+                                Exception.Connector = PivotExceptionConnector.LessThan
                                 Exception.BackColor = Color.FromArgb(180, Color.Red)
                                 Exception.ForeColor = Color.White
                                 If PivCell.Cell.Value IsNot Nothing Then
-                                    Exception.AddValue(CType(PivCell.Cell.Value, String))
+                                    Exception.Value = PivCell.Cell.Value
                                 End If
-                                PivCell.ItemValue.Exceptions.Add(Exception)
-                                Me.UpdateExceptions()
-                                ' The rule is already in the list when this PivotMeasure cast
-                                ' runs.
-                                DisplayExceptions(CType(PivCell.ItemValue, PivotMeasure), Exception)
-                                Me.Redraw()
-                                OnPropertyChanged(Me, PivotTableEvents.CellChanged, PivCell.ItemValue)
+                                PivCell.PivotMeasure.PivotExceptions.Add(Exception)
+                                ' The rule is already in the list when it is displayed.
+                                DisplayExceptions(PivCell.PivotMeasure, Exception)
+                                Me.Invalidate()
+                                OnPropertyChanged(Me, PivotTableEvents.Exception_Added, PivCell.PivotMeasure)
                             End If
                         End If
                     End If

@@ -21,15 +21,15 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Private Sub DisplayExceptions()
         ' Check if the pivot data is NULL or not.
-        If Me.MyPivotData Is Nothing Then
+        If Me.PivotData Is Nothing Then
             Return
-        ElseIf Me.MyPivotData.MyPivotColumns Is Nothing Then
+        ElseIf Me.PivotData.PivotMeasures Is Nothing Then
             Return
-        ElseIf (Me.MyPivotData.MyPivotColumns.Count > 0) AndAlso (Me.MyPivotData.MyPivotMeasures.Count > 0) Then
+        ElseIf (Me.PivotData.ColumnCount > 0) AndAlso (Me.PivotData.PivotMeasures.Count > 0) Then
             Dim myException As PivotException
-            For Each myPivotMeasure As PivotMeasure In Me.MyPivotData.MyPivotMeasures
-                If MyPivotDataUniqueEntryPoint.HasPivotException(myPivotMeasure) Then
-                    For Each myException In myPivotMeasure.MyPivotExceptions
+            For Each myPivotMeasure As PivotMeasure In Me.PivotData.PivotMeasures
+                If myPivotMeasure.IsExceptionDefined Then
+                    For Each myException In myPivotMeasure.PivotExceptions
                         DisplayExceptions(myPivotMeasure, myException)
                     Next
                 End If

@@ -11,34 +11,20 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' Adds seven items under the parent menu in three groups: "&gt;=" and "&lt;=", then "&gt;" and
-    ''' "&lt;", then "=" and "&lt;&gt;", then a custom item. Each caption joins the cell data with
-    ''' its CellExcWeight formatted by ToString under the current culture.
+    ''' "&lt;", then "=" and "&lt;&gt;", then a custom item. Each caption joins the cell's measure
+    ''' caption with the cell's value.
     ''' </summary>
     Private Sub PrepareExceptionsMenus(ByRef MyParentMenu As ToolStripMenuItem, ByVal MyAdomdPivotCell As AdomdPivotCell)
 
         Dim menuItem As ToolStripMenuItem
 
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " >= " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellMaxMoreClicked)
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " >= " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxMoreClicked)
 
         AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
 
         MyParentMenu.DropDownItems.Add(menuItem)
 
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " <= " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellMinMoreClicked)
-
-        AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
-
-        MyParentMenu.DropDownItems.Add(menuItem)
-
-        MyParentMenu.DropDownItems.Add(New ToolStripSeparator)
-
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " > " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellMaxClicked)
-
-        AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
-
-        MyParentMenu.DropDownItems.Add(menuItem)
-
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " < " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellMinClicked)
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " <= " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinMoreClicked)
 
         AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
 
@@ -46,13 +32,13 @@ Partial Public Class AdomdPivotTable
 
         MyParentMenu.DropDownItems.Add(New ToolStripSeparator)
 
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " = " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellEqualClicked)
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " > " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMaxClicked)
 
         AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
 
         MyParentMenu.DropDownItems.Add(menuItem)
 
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " <> " + MyAdomdPivotCell.CellExcWeight.ToString, Nothing, AddressOf Me.ExceptionCellNotEqualClicked)
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " < " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellMinClicked)
 
         AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
 
@@ -60,7 +46,21 @@ Partial Public Class AdomdPivotTable
 
         MyParentMenu.DropDownItems.Add(New ToolStripSeparator)
 
-        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.Adomd_Data + " ... ", Nothing, AddressOf Me.ExceptionCellCustomClicked)
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " = " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellEqualClicked)
+
+        AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
+
+        MyParentMenu.DropDownItems.Add(menuItem)
+
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " <> " + CStr(MyAdomdPivotCell.Cell.Value), Nothing, AddressOf Me.ExceptionCellNotEqualClicked)
+
+        AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
+
+        MyParentMenu.DropDownItems.Add(menuItem)
+
+        MyParentMenu.DropDownItems.Add(New ToolStripSeparator)
+
+        menuItem = New ToolStripMenuItem(MyAdomdPivotCell.PivotMeasure.Caption + " ... ", Nothing, AddressOf Me.ExceptionCellCustomClicked)
 
         AddAdomdDataToMenuItem(menuItem, MyAdomdPivotCell)
 

@@ -45,4 +45,23 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
+    Private Sub IsolateCellMaxMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+    Private Sub IsolateCellMinMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+    Private Sub IsolateCellMaxClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+    Private Sub IsolateCellMinClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+    Private Sub IsolateCellEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+    Private Sub IsolateCellNotEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
 End Class

@@ -8,7 +8,7 @@ Partial Public Class AdomdPivotTable
     Inherits PivotTable
 
     ''' <summary>
-    ''' Adds an exception rule for the clicked cell's measure with the And connector. The menu
+    ''' Adds an exception rule for the clicked cell's measure with the Equal connector. The menu
     ''' item's Tag must hold the cell.
     ''' </summary>
     Private Sub ExceptionCellEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
@@ -43,36 +43,24 @@ Partial Public Class AdomdPivotTable
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
             If myCell.PivotMeasure Is Nothing = False Then
-                ' The measure's Tag must be a String or Nothing. Any other type makes CType throw
-                ' here.
-                pe = New PivotException(CType(myCell.PivotMeasure.Tag, String))
-                pe.MeasureName = myCell.PivotMeasure.Name
-                pe.GroupMembers = False
-                pe.ExceptionConnector = PivotExceptionConnector.And
-                pe.CubeName = Me.CubeName
-                ' Operator and value are left as empty strings. Only the cube, measure, member and
-                ' connector are filled in.
-                pe.ComparisonOperator = ""
-                pe.Value = ""
-                ' If the cell has no member, MemberName is never assigned.
-                If myCell.Cell.Member Is Nothing = False Then
-                    pe.MemberName = myCell.Cell.Member.UniqueName
-                End If
+                pe = New PivotException(myCell.PivotMeasure.Name)
+                pe.Connector = PivotExceptionConnector.Equal
+                pe.Value = myCell.Cell.Value
                 ' The exception joins the measure's list before DisplayExceptions runs.
-                myCell.PivotMeasure.Exceptions.Add(pe)
+                myCell.PivotMeasure.PivotExceptions.Add(pe)
                 BeginUpdate()
                 DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
                 EndUpdate()
                 ' Listeners are notified only after EndUpdate, once the grid shows the new
                 ' exception.
-                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.PivotMeasure)
+                OnPropertyChanged(Me, PivotTableEvents.Exception_Added, myCell.PivotMeasure)
             End If
         End If
 
     End Sub
 
     ''' <summary>
-    ''' This matches the equal handler except that the connector is Or.
+    ''' This matches the equal handler except that the connector is NotEqual.
     ''' </summary>
     Private Sub ExceptionCellNotEqualClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim myCell As AdomdPivotCell
@@ -102,21 +90,14 @@ Partial Public Class AdomdPivotTable
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
             If myCell.PivotMeasure Is Nothing = False Then
-                pe = New PivotException(CType(myCell.PivotMeasure.Tag, String))
-                pe.MeasureName = myCell.PivotMeasure.Name
-                pe.GroupMembers = False
-                pe.ExceptionConnector = PivotExceptionConnector.Or
-                pe.CubeName = Me.CubeName
-                pe.ComparisonOperator = ""
-                pe.Value = ""
-                If myCell.Cell.Member Is Nothing = False Then
-                    pe.MemberName = myCell.Cell.Member.UniqueName
-                End If
-                myCell.PivotMeasure.Exceptions.Add(pe)
+                pe = New PivotException(myCell.PivotMeasure.Name)
+                pe.Connector = PivotExceptionConnector.NotEqual
+                pe.Value = myCell.Cell.Value
+                myCell.PivotMeasure.PivotExceptions.Add(pe)
                 BeginUpdate()
                 DisplayExceptions(CType(myCell.PivotMeasure, PivotMeasure), pe)
                 EndUpdate()
-                OnPropertyChanged(Me, PivotTableEvents.ExceptionsChanged, myCell.PivotMeasure)
+                OnPropertyChanged(Me, PivotTableEvents.Exception_Added, myCell.PivotMeasure)
             End If
         End If
     End Sub
@@ -147,35 +128,17 @@ Partial Public Class AdomdPivotTable
             myCell = CType(myItem.Tag, AdomdPivotCell)
 
             If myCell.PivotMeasure Is Nothing = False Then
-                ' Passes the measure to the Rules action instead of building an exception here.
-                DoAction(PivotTableOperations.Rules, myCell.PivotMeasure)
+                ' Passes the measure to the Exception_Create operation instead of building an exception here.
+                DoThisOperation(PivotTableOperations.Exception_Create, myCell.PivotMeasure)
             End If
         End If
     End Sub
 
 
-    Private Sub IsolateCellMaxMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
 
-    End Sub
 
-    Private Sub IsolateCellMinMoreClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
 
-    End Sub
 
-    Private Sub IsolateCellMaxClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
 
-    End Sub
-
-    Private Sub IsolateCellMinClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-    End Sub
-
-    Private Sub IsolateCellEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-    End Sub
-
-    Private Sub IsolateCellNotEqualClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-    End Sub
 
 End Class
