@@ -16,6 +16,7 @@ Public Enum QueryUsageMode
     SnapshotAnalysis = SnapShot
     DAXTable = DAX
     Raw = Pivot
+    DrillDown = Pivot
     None = 7
     ''' <summary>The two modes in which AdomdRankTrendTable.CreateInstance gives a rank trend table.</summary>
     IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
