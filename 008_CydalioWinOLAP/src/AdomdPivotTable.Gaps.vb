@@ -145,7 +145,8 @@ Partial Public Class AdomdPivotTable
     ''' Lays the cell set out on the grid: one fixed row for each member of a column tuple (the
     ''' column headers), one fixed column for each member of a row tuple (the row headers), the
     ''' row levels' names in the corner, and each cell's formatted value where its row and column
-    ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data.
+    ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data;
+    ''' the measures' exceptions then highlight their cells (as the left-out grid layout did).
     ''' </summary>
     Private Sub DisplayCellSet()
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
@@ -189,6 +190,7 @@ Partial Public Class AdomdPivotTable
                     Me.SetUserData(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, MyCell)
                 Next
             Next
+            Me.DisplayExceptions()
         Finally
             Me.EndUpdate()
         End Try
@@ -416,6 +418,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Friend Function GetPivotMeasure(ByVal MyRow As Integer, ByVal MyColumn As Integer) As Cydalio.Olap.Data.PivotMeasure
         If Me.PivotMeasures Is Nothing OrElse Me.PivotMeasures.Count = 0 Then Return Nothing
+        If Me.IsCalculatedCell(MyRow, MyColumn) Then Return Nothing
         If Me.PivotMeasures.Count = 1 Then Return Me.PivotMeasures(0)
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 OrElse MyRow < mvarStartRow OrElse MyColumn < mvarStartColumn OrElse MyRow >= Me.Rows.Count OrElse MyColumn >= Me.Cols.Count Then Return Nothing
         For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In Me.PivotMeasures
