@@ -18,7 +18,11 @@ Partial Public Class AdomdPivotTable
     Private Sub DisplayExceptions(ByRef MyPivotMeasure As PivotMeasure, ByRef MyException As PivotException)
         If MyPivotMeasure Is Nothing OrElse MyException Is Nothing OrElse mvarCellSet Is Nothing OrElse Not MyException.IsEnabled Then Exit Sub
         Dim MyConnector As PivotExceptionConnector = MyException.Connector
-        If MyConnector = PivotExceptionConnector.AboveAverage OrElse MyConnector = PivotExceptionConnector.BelowAverage Then Me.PrepareDescriptiveStatistics(MyPivotMeasure)
+        Dim MyAverage As Double = 0
+        If MyConnector = PivotExceptionConnector.AboveAverage OrElse MyConnector = PivotExceptionConnector.BelowAverage Then
+            Me.PrepareDescriptiveStatistics(MyPivotMeasure)
+            MyAverage = MyPivotMeasure.DescriptiveStatistics.MeanAverage
+        End If
         Me.PrepareExceptionCells(MyPivotMeasure, MyException)
         Dim MyCells As New List(Of IExceptionCell)(MyException.ExceptionCells)
         Dim MyValue As Double = If(IsNumeric(MyException.Value), CDbl(MyException.Value), 0)
@@ -45,8 +49,8 @@ Partial Public Class AdomdPivotTable
                     MyMatch = MyCellValue <= MyValue OrElse MyIsAbove
                 Case PivotExceptionConnector.PEC_Top, PivotExceptionConnector.PEC_TopPercent : MyMatch = MyIndex < MyCount
                 Case PivotExceptionConnector.PEC_Bottom, PivotExceptionConnector.PEC_BottomPercent : MyMatch = MyIndex >= MyCells.Count - MyCount
-                Case PivotExceptionConnector.PEC_AboveAverage : MyMatch = MyCellValue > MyPivotMeasure.Average
-                Case PivotExceptionConnector.PEC_BelowAverage : MyMatch = MyCellValue < MyPivotMeasure.Average
+                Case PivotExceptionConnector.PEC_AboveAverage : MyMatch = MyCellValue > MyAverage
+                Case PivotExceptionConnector.PEC_BelowAverage : MyMatch = MyCellValue < MyAverage
                 Case Else : MyMatch = False
             End Select
             If Not MyMatch Then Continue For

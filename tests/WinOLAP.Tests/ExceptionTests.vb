@@ -1,0 +1,73 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP
+Imports Xunit
+
+''' <summary>
+''' A measure's conditional-format exceptions (PivotMeasure.PivotExceptions) over the sample cube's
+''' product quantities: the pivot menu's exception items add one for the clicked cell's value and
+''' highlight the cells that meet it, and a measure's exceptions highlight their cells again each
+''' time the table shows its result.
+''' </summary>
+Public Class ExceptionTests
+
+    Private Const ProductQuantities As String = "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]"
+
+    ''' <summary>The values of the data cells drawn with the exception's highlight, greatest first.</summary>
+    Private Shared Function Highlighted(ByVal MyTable As PivotTable, ByVal MyException As PivotException) As Double()
+        Dim MyValues As New List(Of Double)
+        For MyRow As Integer = MyTable.Rows.Fixed To MyTable.Rows.Count - 1
+            Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = MyTable.GetCellStyle(MyRow, MyTable.Cols.Fixed)
+            If MyStyle IsNot Nothing AndAlso MyStyle.Name = MyException.MaxName Then MyValues.Add(CDbl(MyTable.GetCellValue(MyRow, MyTable.Cols.Fixed)))
+        Next
+        Return MyValues.OrderByDescending(Function(v) v).ToArray()
+    End Function
+
+    Private Shared Function Values(ByVal MyTable As PivotTable) As Double()
+        Return Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).Select(Function(r) CDbl(MyTable.GetCellValue(r, MyTable.Cols.Fixed))).OrderByDescending(Function(v) v).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TheMenusAtLeastItemHighlightsTheCellsFromTheClickedValueUp()
+        Using MySample As New SamplePivotTable(ProductQuantities)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyMeasure As PivotMeasure = MyTable.PivotMeasures.Single()
+            Dim MyRow As Integer = MyTable.Rows.Fixed + 2
+            Dim MyValue As Double = CDbl(MyTable.GetCellValue(MyRow, MyTable.Cols.Fixed))
+            Dim MyMenu As New ToolStripMenuItem("Exceptions")
+            GetType(AdomdPivotTable).GetMethod("PrepareExceptionsMenus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTable, {MyMenu, AdomdPivotCell.CreateInstance(CType(MyTable, AdomdPivotTable), MyRow, MyTable.Cols.Fixed)})
+
+            MyMenu.DropDownItems(0).PerformClick()
+
+            Dim MyException As PivotException = MyMeasure.PivotExceptions.Single()
+            Assert.Equal(PivotExceptionConnector.PEC_MoreOrEqual, MyException.Connector)
+            Assert.Equal(Values(MyTable).Where(Function(v) v >= MyValue).ToArray(), Highlighted(MyTable, MyException))
+            Assert.Equal(Highlighted(MyTable, MyException), MyException.ExceptionCells.Select(Function(c) c.Value).ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>The quantities are 47, 35, 33, 25 and 22 (average 32.4); the ranks are those of the cells to highlight, greatest first.</summary>
+    <Theory>
+    <InlineData(PivotExceptionConnector.PEC_Top, 2, "0,1")>
+    <InlineData(PivotExceptionConnector.PEC_Bottom, 2, "3,4")>
+    <InlineData(PivotExceptionConnector.PEC_TopPercent, 40, "0,1")>
+    <InlineData(PivotExceptionConnector.PEC_AboveAverage, 0, "0,1,2")>
+    <InlineData(PivotExceptionConnector.PEC_BelowAverage, 0, "3,4")>
+    <InlineData(PivotExceptionConnector.PEC_Equal, 33, "2")>
+    <InlineData(PivotExceptionConnector.PEC_Different, 33, "0,1,3,4")>
+    Public Sub TheRulesHighlightTheCellsThatMeetThemWhenTheTableRuns(ByVal MyConnector As PivotExceptionConnector, ByVal MyValue As Integer, ByVal MyRanks As String)
+        Using MySample As New SamplePivotTable(ProductQuantities)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyValues As Double() = Values(MyTable)
+            Dim MyException As New PivotException(MyTable.PivotMeasures.Single().Name) With {.Connector = MyConnector, .Value = MyValue, .BackColor = Color.Yellow}
+            MyTable.PivotMeasures.Single().PivotExceptions.Add(MyException)
+
+            MyTable.ExecuteQuery()
+            SamplePivotTable.WaitForQuery(MyTable)
+
+            Dim MyExpected As Double() = MyRanks.Split({","c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(i) MyValues(CInt(i))).ToArray()
+            Assert.Equal(MyExpected, Highlighted(MyTable, MyException))
+            Assert.Equal(Color.Yellow.ToArgb(), MyTable.Styles(MyException.MaxName).BackColor.ToArgb())
+        End Using
+    End Sub
+
+End Class
