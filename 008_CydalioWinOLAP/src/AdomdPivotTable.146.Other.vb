@@ -67,4 +67,66 @@ Partial Public Class AdomdPivotTable
 
     End Sub
 
+    ''' <summary>
+    ''' Find is used when we do not know in which hierarchy the Member belongs.
+    ''' </summary>
+    Private Sub OnMenuFind(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+
+        Dim MyDesign As ToolStripMenuItem
+        Dim IsNothing As Boolean
+
+        IsNothing = MySender Is Nothing
+        If IsNothing Then Return
+
+        ' Only a ToolStripMenuItem of exactly that type is accepted; any other sender ends the
+        ' handler.
+        IsNothing = Not (MySender.GetType() Is GetType(ToolStripMenuItem))
+        If IsNothing Then Return
+
+        MyDesign = CType(MySender, ToolStripMenuItem)
+
+        IsNothing = MyDesign Is Nothing
+        If IsNothing Then Return
+
+        IsNothing = MyDesign.Tag Is Nothing
+        If IsNothing Then Return
+
+        Dim HierarchicalSearch As Boolean = True
+
+        ' Here the flag is True when the tag is a Hierarchy, so the Not below returns for every
+        ' other tag type and only a Hierarchy reaches FindHierarchy.
+        IsNothing = (HierarchicalSearch = (MyDesign.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)))
+
+        If Not IsNothing Then Return
+
+        Me.FindHierarchy(CType(MyDesign.Tag, Cydalio.Connectors.Olap.Hierarchy))
+
+    End Sub
+
+    ''' <summary>
+    ''' The currently highlighted Members should be made visible only.
+    ''' </summary>
+    Private Sub IsolateMembers(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim MyDesign As ToolStripMenuItem
+        Dim IsNothing As Boolean
+
+        IsNothing = MySender Is Nothing
+        If IsNothing Then Return
+
+        IsNothing = Not (MySender.GetType() Is GetType(ToolStripMenuItem))
+        If IsNothing Then Return
+
+        MyDesign = CType(MySender, ToolStripMenuItem)
+
+        IsNothing = MyDesign Is Nothing
+        If IsNothing Then Return
+
+        IsNothing = MyDesign.Tag Is Nothing
+        If IsNothing Then Return
+
+        ' The tag is passed on unchecked; IsolateMembers receives whatever the menu item carries.
+        Me.DoThisOperation(PivotTableOperations.IsolateMembers, MyDesign.Tag)
+
+    End Sub
+
 End Class

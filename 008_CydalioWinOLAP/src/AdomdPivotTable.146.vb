@@ -13,41 +13,6 @@ Partial Public Class AdomdPivotTable
 
 #Region " Context Menu Handling "
 
-    ''' <summary>
-    ''' Find is used when we do not know in which hierarchy the Member belongs.
-    ''' </summary>
-    Private Sub OnMenuFind(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-
-        Dim MyDesign As ToolStripMenuItem
-        Dim IsNothing As Boolean
-
-        IsNothing = MySender Is Nothing
-        If IsNothing Then Return
-
-        ' Only a ToolStripMenuItem of exactly that type is accepted; any other sender ends the
-        ' handler.
-        IsNothing = Not (MySender.GetType() Is GetType(ToolStripMenuItem))
-        If IsNothing Then Return
-
-        MyDesign = CType(MySender, ToolStripMenuItem)
-
-        IsNothing = MyDesign Is Nothing
-        If IsNothing Then Return
-
-        IsNothing = MyDesign.Tag Is Nothing
-        If IsNothing Then Return
-
-        Dim HierarchicalSearch As Boolean = True
-
-        ' Here the flag is True when the tag is a Hierarchy, so the Not below returns for every
-        ' other tag type and only a Hierarchy reaches FindHierarchy.
-        IsNothing = (HierarchicalSearch = (MyDesign.Tag.GetType() Is GetType(Cydalio.Connectors.Olap.Hierarchy)))
-
-        If Not IsNothing Then Return
-
-        Me.FindHierarchy(CType(MyDesign.Tag, Cydalio.Connectors.Olap.Hierarchy))
-
-    End Sub
 
 
     ''' <summary>
@@ -72,36 +37,11 @@ Partial Public Class AdomdPivotTable
         If IsNothing Then Return
 
         ' No type check is made on the tag here, so whatever object the menu item carries goes to
-        ' ApplyOperation.
-        Me.ApplyOperation(Cydalio.Win.Controls.PivotTableOperations.HideAllButThis, MyDesign.Tag)
+        ' DoThisOperation.
+        Me.DoThisOperation(PivotTableOperations.IsolateMember, MyDesign.Tag)
 
     End Sub
 
-    ''' <summary>
-    ''' The currently highlighted Members should be made visible only.
-    ''' </summary>
-    Private Sub IsolateMembers(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim MyDesign As ToolStripMenuItem
-        Dim IsNothing As Boolean
-
-        IsNothing = MySender Is Nothing
-        If IsNothing Then Return
-
-        IsNothing = Not (MySender.GetType() Is GetType(ToolStripMenuItem))
-        If IsNothing Then Return
-
-        MyDesign = CType(MySender, ToolStripMenuItem)
-
-        IsNothing = MyDesign Is Nothing
-        If IsNothing Then Return
-
-        IsNothing = MyDesign.Tag Is Nothing
-        If IsNothing Then Return
-
-        ' The tag is passed on unchecked; HideAllButSome receives whatever the menu item carries.
-        Me.ApplyOperation(Cydalio.Win.Controls.PivotTableOperations.HideAllButSome, MyDesign.Tag)
-
-    End Sub
 
     ''' <summary>
     ''' The currently highlighted Members should be made visible only.
@@ -124,8 +64,8 @@ Partial Public Class AdomdPivotTable
         IsNothing = MyDesign.Tag Is Nothing
         If IsNothing Then Return
 
-        ' As in the other member handlers, the tag's type is not checked before HideAllButMore.
-        Me.ApplyOperation(Cydalio.Win.Controls.PivotTableOperations.HideAllButMore, MyDesign.Tag)
+        ' As in the other member handlers, the tag's type is not checked before IsolateMemberMore.
+        Me.DoThisOperation(PivotTableOperations.IsolateMemberMore, MyDesign.Tag)
 
     End Sub
 
@@ -152,7 +92,7 @@ Partial Public Class AdomdPivotTable
         If IsNothing Then Return
 
         ' The tag is passed unchecked, unlike RemoveHeirarchy, which demands a Hierarchy.
-        Me.ApplyOperation(Cydalio.Win.Controls.PivotTableOperations.RemoveMember, MyDesign.Tag)
+        Me.DoThisOperation(PivotTableOperations.RemoveMember, MyDesign.Tag)
 
     End Sub
 

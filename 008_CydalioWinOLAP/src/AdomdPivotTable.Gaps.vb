@@ -498,6 +498,8 @@ Partial Public Class AdomdPivotTable
                 If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
                 Dim MyMdxCommand As String = Me.ReplaceFilter(MyHierarchy)
                 If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+            Case PivotTableOperations.IsolateMember, PivotTableOperations.RemoveMember
+                Me.DoMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RowAxisFunction_Edit, PivotTableOperations.RowAxisFunction_Remove, PivotTableOperations.ColumnAxisFunction_Edit, PivotTableOperations.ColumnAxisFunction_Remove
                 Me.DoAxisFunctionOperation(MyOperation, MyObject)
             Case Else

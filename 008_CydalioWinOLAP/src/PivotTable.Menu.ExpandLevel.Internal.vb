@@ -24,21 +24,21 @@ Partial Public Class AdomdPivotTable
         Exit Sub
       Else
 
-        MyLevel = Me.Cube.Levels(MyMember.LevelDepth)
+        MyLevel = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
 
         If MyLevel Is Nothing Then
           Exit Sub
-        ElseIf MyLevel.Child Is Nothing Then
+        ElseIf MyLevel.[Next] Is Nothing Then
           Exit Sub
         End If
 
         ' The listing starts one level down, so the level at the member's own depth is never
         ' offered.
-        MyLevel = MyLevel.Child
+        MyLevel = MyLevel.[Next]
 
         ' Image index 80 marks the member entry. Level entries use their Depth as the image
         ' index.
-        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(ImageList, 80), AddressOf ExpandSetMenuClickedExt)
+        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(Me.ImageList16, 80), AddressOf ExpandSetMenuClickedExt)
         MyItem.Tag = MyMember
         MyMenu.DropDownItems.Add(MyItem)
 
@@ -48,15 +48,15 @@ Partial Public Class AdomdPivotTable
         ' entries are added.
         Do While (MyLevel Is Nothing = False)
 
-          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(ImageList, MyLevel.Depth), AddressOf ExpandSetDescendantLevelExt)
+          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(Me.ImageList16, MyLevel.Depth), AddressOf ExpandSetDescendantLevelExt)
           MyItem.Tag = MyLevel
 
           MyMenu.DropDownItems.Add(MyItem)
 
-          If MyLevel.Child Is Nothing Then
+          If MyLevel.[Next] Is Nothing Then
             MyLevel = Nothing
           Else
-            MyLevel = MyLevel.Child
+            MyLevel = MyLevel.[Next]
           End If
         Loop
 
@@ -89,15 +89,15 @@ Partial Public Class AdomdPivotTable
         Exit Try
       End If
 
-      MyLevel = Me.Cube.Levels(MyMember.LevelDepth)
+      MyLevel = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
 
-      If MyLevel.Child Is Nothing Then
+      If MyLevel.[Next] Is Nothing Then
         Exit Try
       End If
 
-      MyLevel = MyLevel.Child
+      MyLevel = MyLevel.[Next]
 
-      MyServerType = MyLevel.ServerType
+      MyServerType = MyLevel.Server.ServerType
 
       ' Only the first level depends on the server type. AnalysisServices gets a member-tagged
       ' entry. Other types above zero get a level-tagged one. Zero or below gets no first entry,
@@ -105,40 +105,40 @@ Partial Public Class AdomdPivotTable
       If MyServerType = Cydalio.Connectors.Olap.OlapServerType.AnalysisServices Then
         ' For a level named City with 120 members, the caption reads "City ( 120 Members)".
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandLevel)
         MyItem.Tag = MyMember
         MyMenu.DropDownItems.Add(MyItem)
       ElseIf MyServerType > 0 Then
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandNextLevel)
         MyItem.Tag = MyLevel
         MyMenu.DropDownItems.Add(MyItem)
       End If
 
-      If MyLevel.Child Is Nothing Then
+      If MyLevel.[Next] Is Nothing Then
         Exit Try
       End If
 
       ' Deeper levels always take the level-tagged next-level handler, whatever the server type.
-      MyLevel = MyLevel.Child
+      MyLevel = MyLevel.[Next]
 
       Do While MyLevel Is Nothing = False
 
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandNextLevel)
         MyItem.Tag = MyLevel
         MyMenu.DropDownItems.Add(MyItem)
 
-        If MyLevel.Child Is Nothing Then
+        If MyLevel.[Next] Is Nothing Then
           MyLevel = Nothing
         Else
-          MyLevel = MyLevel.Child
+          MyLevel = MyLevel.[Next]
         End If
       Loop
 
@@ -166,51 +166,51 @@ Partial Public Class AdomdPivotTable
         Exit Try
       End If
 
-      MyLevel = Me.Cube.Levels(MyMember.LevelDepth)
+      MyLevel = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
 
-      If MyLevel.Child Is Nothing Then
+      If MyLevel.[Next] Is Nothing Then
         Exit Try
       End If
 
-      MyLevel = MyLevel.Child
+      MyLevel = MyLevel.[Next]
 
-      MyServerType = MyLevel.ServerType
+      MyServerType = MyLevel.Server.ServerType
 
       If MyServerType = Cydalio.Connectors.Olap.OlapServerType.AnalysisServices Then
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandLevelExt)
         MyItem.Tag = MyMember
         MyMenu.DropDownItems.Add(MyItem)
       ElseIf MyServerType > 0 Then
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandNextLevelExt)
         MyItem.Tag = MyLevel
         MyMenu.DropDownItems.Add(MyItem)
       End If
 
-      If MyLevel.Child Is Nothing Then
+      If MyLevel.[Next] Is Nothing Then
         Exit Try
       End If
 
-      MyLevel = MyLevel.Child
+      MyLevel = MyLevel.[Next]
 
       Do While MyLevel Is Nothing = False
 
         MyItem = New ToolStripMenuItem(
-         MyLevel.Name & " ( " & MyLevel.Population.ToString & " Members)",
-         buildImage(ImageList, MyLevel.Depth),
+         MyLevel.Name & " ( " & MyLevel.MemberCount.ToString & " Members)",
+         buildImage(Me.ImageList16, MyLevel.Depth),
          AddressOf OnMenuInternalExpandNextLevelExt)
         MyItem.Tag = MyLevel
         MyMenu.DropDownItems.Add(MyItem)
 
-        If MyLevel.Child Is Nothing Then
+        If MyLevel.[Next] Is Nothing Then
           MyLevel = Nothing
         Else
-          MyLevel = MyLevel.Child
+          MyLevel = MyLevel.[Next]
         End If
       Loop
 
@@ -237,17 +237,17 @@ Partial Public Class AdomdPivotTable
 
       Else
 
-        MyLevel = Me.Cube.Levels(MyMember.LevelDepth)
+        MyLevel = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
 
         If MyLevel Is Nothing Then
           Exit Sub
-        ElseIf MyLevel.Child Is Nothing Then
+        ElseIf MyLevel.[Next] Is Nothing Then
           Exit Sub
         End If
 
-        MyLevel = MyLevel.Child
+        MyLevel = MyLevel.[Next]
 
-        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(ImageList, 80), AddressOf ExpandMemberWithChildrenClicked)
+        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(Me.ImageList16, 80), AddressOf ExpandMemberWithChildrenClicked)
         MyItem.Tag = MyMember
         MyMenu.DropDownItems.Add(MyItem)
 
@@ -255,15 +255,15 @@ Partial Public Class AdomdPivotTable
 
         Do While MyLevel Is Nothing = False
 
-          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(ImageList, MyLevel.Depth), AddressOf ExpandMemberDescendantLevelExt)
+          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(Me.ImageList16, MyLevel.Depth), AddressOf ExpandMemberDescendantLevelExt)
           MyItem.Tag = MyLevel
 
           MyMenu.DropDownItems.Add(MyItem)
 
-          If MyLevel.Child Is Nothing Then
+          If MyLevel.[Next] Is Nothing Then
             MyLevel = Nothing
           Else
-            MyLevel = MyLevel.Child
+            MyLevel = MyLevel.[Next]
           End If
         Loop
 
@@ -302,17 +302,17 @@ Partial Public Class AdomdPivotTable
 
       Else
 
-        MyLevel = Me.Cube.Levels(MyMember.LevelDepth)
+        MyLevel = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
 
         If MyLevel Is Nothing Then
           Exit Sub
-        ElseIf MyLevel.Child Is Nothing Then
+        ElseIf MyLevel.[Next] Is Nothing Then
           Exit Sub
         End If
 
-        MyLevel = MyLevel.Child
+        MyLevel = MyLevel.[Next]
 
-        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(ImageList, 80), AddressOf ExpandSetMenuClicked)
+        MyItem = New ToolStripMenuItem(MyMember.Caption, buildImage(Me.ImageList16, 80), AddressOf ExpandSetMenuClicked)
         MyItem.Tag = MyMember
 
         MyMenu.DropDownItems.Add(MyItem)
@@ -321,15 +321,15 @@ Partial Public Class AdomdPivotTable
 
         Do While MyLevel Is Nothing = False
 
-          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(ImageList, MyLevel.Depth), AddressOf ExpandSetDescendantLevel)
+          MyItem = New ToolStripMenuItem(MyLevel.Name, buildImage(Me.ImageList16, MyLevel.Depth), AddressOf ExpandSetDescendantLevel)
           MyItem.Tag = MyLevel
 
           MyMenu.DropDownItems.Add(MyItem)
 
-          If MyLevel.Child Is Nothing Then
+          If MyLevel.[Next] Is Nothing Then
             MyLevel = Nothing
           Else
-            MyLevel = MyLevel.Child
+            MyLevel = MyLevel.[Next]
           End If
         Loop
 

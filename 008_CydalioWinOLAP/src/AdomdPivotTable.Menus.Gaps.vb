@@ -1,0 +1,235 @@
+Partial Public Class AdomdPivotTable
+    Inherits PivotTable
+
+#Region " Right-click menus "
+
+    ''' <summary>
+    ''' A right-click on the grid: on a row header holding a member, the menu of that row's
+    ''' members (OnShowPopupMenuForMembers: isolate, remove, drill); the menu shows at the mouse
+    ''' when it has items.
+    ''' </summary>
+    Protected Overrides Sub OnGridRightMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
+        If Me.IsBusy OrElse Me.MouseRow < 0 OrElse Me.MouseCol < 0 Then Exit Sub
+        Dim MyRow As Integer = Me.MouseRow, MyCol As Integer = Me.MouseCol
+        Me.PopupMenu.Items.Clear()
+        If TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Member AndAlso MyRow >= Me.Rows.Fixed AndAlso MyCol < Me.Cols.Fixed Then
+            Me.OnShowPopupMenuForMembers(MyRow, Me.PopupMenu, True)
+        End If
+        If Me.PopupMenu.Items.Count > 0 Then Me.PopupMenu.Show(Me, e.Location)
+    End Sub
+
+    ''' <summary>
+    ''' A member's drill-to-level menu: the member itself (its children), then one item for each
+    ''' level below its own (its descendants there), then its top and bottom N children.
+    ''' </summary>
+    Private Sub PrepareInternalExpandLevelsMenu(ByRef MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByRef MyMenu As ToolStripMenuItem)
+        Dim MyLevel As Cydalio.Connectors.Olap.Level = AdomdHelper.GetParentLevel(Me.Cube, MyMember)
+        If MyLevel Is Nothing OrElse MyLevel.Next Is Nothing Then Exit Sub
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem(MyMember.Caption, Nothing, AddressOf ExpandMemberClicked) With {.Tag = MyMember})
+        MyMenu.DropDownItems.Add(New ToolStripSeparator)
+        MyLevel = MyLevel.Next
+        Do While MyLevel IsNot Nothing
+            MyMenu.DropDownItems.Add(New ToolStripMenuItem(MyLevel.Caption, Nothing, AddressOf ExpandMemberDescendantLevelClicked) With {.Tag = MyLevel})
+            MyLevel = MyLevel.Next
+        Loop
+        MyMenu.DropDownItems.Add(New ToolStripSeparator)
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem("Top N member(s)", Nothing, AddressOf ExpandMemberTopClicked) With {.Tag = MyMember})
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem("Bottom N member(s)", Nothing, AddressOf ExpandMemberBottomClicked) With {.Tag = MyMember})
+    End Sub
+
+    ''' <summary>The image at an index of an image list; Nothing without the list or past its end.</summary>
+    Private Shared Function buildImage(ByVal MyImageList As ImageList, ByVal MyIndex As Integer) As Image
+        If MyImageList Is Nothing OrElse MyIndex < 0 OrElse MyIndex >= MyImageList.Images.Count Then Return Nothing
+        Return MyImageList.Images(MyIndex)
+    End Function
+
+#End Region
+
+#Region " Member operations "
+
+    ''' <summary>
+    ''' A member of the result (the popup menus' isolate and remove items) on the axis showing its
+    ''' hierarchy: isolate keeps it alone there, remove keeps the hierarchy's other shown members.
+    ''' The table runs again.
+    ''' </summary>
+    Private Sub DoMemberOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(MyObject, Microsoft.AnalysisServices.AdomdClient.Member)
+        If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
+        If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Dim MyMembers As List(Of Cydalio.Connectors.Olap.Member) = Me.GetShownMembers(MyHierarchy, MyAxis)
+        If MyOperation = PivotTableOperations.IsolateMember Then
+            MyMembers.RemoveAll(Function(M) M.UniqueName <> MyMember.UniqueName)
+        Else
+            MyMembers.RemoveAll(Function(M) M.UniqueName = MyMember.UniqueName)
+        End If
+        Me.SetAxisMembers(MyHierarchy, MyAxis, MyMembers)
+    End Sub
+
+    ''' <summary>
+    ''' A drill item of the popup menus: its member (its Tag, else its owner item's Tag: a level
+    ''' item's member) goes down to the level of its Tag (its children without one); MyKeepMember
+    ''' keeps the member before them (the "with parent" items), MyWholeSet drills every shown
+    ''' member of its level (the "go to child" items), and a function name (TopCount, BottomCount)
+    ''' picks the top or bottom of its children in the functions dialog.
+    ''' </summary>
+    Private Sub OnDrillMenuClicked(ByVal MySender As Object, ByVal MyKeepMember As Boolean, Optional ByVal MyWholeSet As Boolean = False, Optional ByVal MyFunctionName As String = Nothing)
+        Dim MyItem As ToolStripItem = TryCast(MySender, ToolStripItem)
+        If MyItem Is Nothing OrElse MyItem.Tag Is Nothing Then Exit Sub
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(MyItem.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
+        If MyMember Is Nothing AndAlso MyItem.OwnerItem IsNot Nothing Then MyMember = TryCast(MyItem.OwnerItem.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
+        Dim MyFunction As Cydalio.OlapParser.ParserFunction = Nothing
+        If MyFunctionName IsNot Nothing Then
+            MyFunction = Me.GetParserFunction(MyFunctionName)
+            If MyFunction Is Nothing Then Exit Sub
+        End If
+        Me.DrillMember(MyMember, TryCast(MyItem.Tag, Cydalio.Connectors.Olap.Level), MyKeepMember, MyWholeSet, MyFunction)
+    End Sub
+
+    ''' <summary>
+    ''' Drills a member of the result down on the axis showing its hierarchy: the member (every
+    ''' shown member of its level for its set) is followed by its descendants at the level (its
+    ''' children without one) and keeps its place only when MyKeepMember. With a function, the
+    ''' hierarchy holds only the member's drilled set, the function applied to it. The table runs again.
+    ''' </summary>
+    Private Sub DrillMember(ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level, ByVal MyKeepMember As Boolean, Optional ByVal MyWholeSet As Boolean = False, Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
+        If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
+        If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Dim MyMembers As New List(Of Cydalio.Connectors.Olap.Member)
+        For Each MyShown As Cydalio.Connectors.Olap.Member In Me.GetShownMembers(MyHierarchy, MyAxis)
+            Dim IsDrilled As Boolean = If(MyWholeSet, MyShown.LevelName = MyMember.LevelName, MyShown.UniqueName = MyMember.UniqueName)
+            If Not IsDrilled AndAlso MyFunction IsNot Nothing Then Continue For
+            If MyKeepMember OrElse Not IsDrilled Then MyMembers.Add(MyShown)
+            If IsDrilled Then MyMembers.AddRange(Me.GetDescendants(MyShown, MyLevel).Where(Function(D) Not MyMembers.Exists(Function(M) M.UniqueName = D.UniqueName)))
+        Next
+        Me.SetAxisMembers(MyHierarchy, MyAxis, MyMembers, MyFunction)
+    End Sub
+
+    ''' <summary>A member's descendants at a level (its children when no deeper level is given), in the cube's order.</summary>
+    Private Function GetDescendants(ByVal MyMember As Cydalio.Connectors.Olap.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level) As List(Of Cydalio.Connectors.Olap.Member)
+        Dim MyResult As New List(Of Cydalio.Connectors.Olap.Member)
+        For Each MyChild As Cydalio.Connectors.Olap.Member In CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Members(MyMember)
+            If MyLevel Is Nothing OrElse MyChild.LevelDepth >= MyLevel.Depth Then MyResult.Add(MyChild) Else MyResult.AddRange(Me.GetDescendants(MyChild, MyLevel))
+        Next
+        Return MyResult
+    End Function
+
+    ''' <summary>
+    ''' The members of a hierarchy the shown result holds on an axis of the table's query (columns:
+    ''' the cell set's first axis, rows: its second), each once, in their order, as the cube's members.
+    ''' </summary>
+    Private Function GetShownMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex) As List(Of Cydalio.Connectors.Olap.Member)
+        Dim MyMembers As New List(Of Cydalio.Connectors.Olap.Member)
+        Dim MyIndex As Integer = If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, 0, 1)
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count <= MyIndex Then Return MyMembers
+        For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(MyIndex).Positions
+            For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                If MyMembers.Exists(Function(M) M.UniqueName = MyMember.UniqueName) OrElse AdomdHelper.GetParentHeirarchyUniqueName(MyCube, MyMember) <> MyHierarchy.UniqueName Then Continue For
+                Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
+                If MyCubeMember IsNot Nothing Then MyMembers.Add(MyCubeMember)
+            Next
+        Next
+        Return MyMembers
+    End Function
+
+    ''' <summary>
+    ''' The given members take their hierarchy's place on an axis of the table's query (a function
+    ''' given is applied to them), the axis is prepared again and the table runs; no member, no change.
+    ''' </summary>
+    Private Sub SetAxisMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyMembers As List(Of Cydalio.Connectors.Olap.Member), Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
+        If MyMembers.Count = 0 Then Exit Sub
+        Dim MyParser As Cydalio.OlapParser.Parser = If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser)
+        Dim MyObjects As New Cydalio.OlapParser.ParserObjects
+        For Each MyMember As Cydalio.Connectors.Olap.Member In MyMembers
+            MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
+        Next
+        MyParser.ReplaceHierarchy(MyHierarchy, MyObjects)
+        If MyFunction IsNot Nothing Then MyParser.ParserHierarchies(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction)
+        MyParser.PrepareMdx(MyAxis, False)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+#End Region
+
+#Region " Drill items "
+
+    Private Sub DDCellClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyMembers As AdomdMembers = TryCast(TryCast(MySender, ToolStripItem)?.Tag, AdomdMembers)
+        If MyMembers Is Nothing Then Exit Sub
+        For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyMembers
+            If MyMember.LevelName <> "[Measures].[MeasuresLevel]" Then Me.DrillMember(MyMember, Nothing, True)
+        Next
+    End Sub
+
+    Private Sub ExpandMemberClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False)
+    End Sub
+
+    Private Sub ExpandMemberWithChildrenClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True)
+    End Sub
+
+    Private Sub ExpandMemberDescendantLevelClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False)
+    End Sub
+
+    Private Sub ExpandMemberDescendantLevelExt(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True)
+    End Sub
+
+    Private Sub OnMenuInternalExpandLevel(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False)
+    End Sub
+
+    Private Sub OnMenuInternalExpandLevelExt(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True)
+    End Sub
+
+    Private Sub OnMenuInternalExpandNextLevel(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False)
+    End Sub
+
+    Private Sub OnMenuInternalExpandNextLevelExt(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True)
+    End Sub
+
+    Private Sub ExpandSetMenuClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False, True)
+    End Sub
+
+    Private Sub ExpandSetMenuClickedExt(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True, True)
+    End Sub
+
+    Private Sub ExpandSetDescendantLevel(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False, True)
+    End Sub
+
+    Private Sub ExpandSetDescendantLevelExt(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True, True)
+    End Sub
+
+    Private Sub ExpandMemberTopClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False, False, "TopCount")
+    End Sub
+
+    Private Sub ExpandMemberBottomClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, False, False, "BottomCount")
+    End Sub
+
+    Private Sub ExpandMemberTopWithChildrenClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True, False, "TopCount")
+    End Sub
+
+    Private Sub ExpandMemberBottomWithChildrenClicked(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.OnDrillMenuClicked(MySender, True, False, "BottomCount")
+    End Sub
+
+#End Region
+
+End Class
