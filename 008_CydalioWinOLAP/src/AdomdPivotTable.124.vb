@@ -23,15 +23,15 @@ Partial Public Class AdomdPivotTable
         Dim vObject As Object
         Dim selRange As PivotRange
 
-        If IsUpdating Then Exit Sub
-        lRange = SelectedRange
+        If IsBusy Then Exit Sub
+        lRange = Selection
         If Not lRange.IsValid Then Exit Sub
         If lRange.IsSingleCell Then
-            OnPropertyChanged(Me, PivotTableEvents.UI_SetSelRange, CObj(lRange))
+            OnPropertyChanged(Me, PivotTableEvents.SingleCellSelected, CObj(lRange))
             Exit Sub
         End If
 
-        If lRange.TopRow >= RowStartIndex AndAlso lRange.LeftCol >= ColumnStartIndex Then
+        If lRange.TopRow >= Rows.Fixed AndAlso lRange.LeftCol >= Cols.Fixed Then
             rowCount = lRange.r2 - lRange.r1 + 1
             colCount = lRange.c2 - lRange.c1 + 1
             lengths = New Integer() {rowCount, colCount}
@@ -81,7 +81,7 @@ Partial Public Class AdomdPivotTable
                 Else
                     selRange.Data = l2array
                 End If
-                OnPropertyChanged(Me, PivotTableEvents.UI_SetSelRange, CObj(selRange))
+                OnPropertyChanged(Me, PivotTableEvents.MultiCellSelected, CObj(selRange))
             End If
         End If
     End Sub
