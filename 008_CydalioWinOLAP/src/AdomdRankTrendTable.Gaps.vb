@@ -98,6 +98,7 @@ Partial Public Class AdomdRankTrendTable
         If MyValues.Count > 0 Then
             MyData.MinY = MyValues.Min()
             MyData.MaxY = MyValues.Max()
+            MyData.StackedMaxY = MyData.MaxY
         End If
         Return MyData
     End Function

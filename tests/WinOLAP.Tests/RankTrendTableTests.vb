@@ -45,7 +45,7 @@ Public Class RankTrendTableTests
     End Sub
 
     ''' <summary>The sales of the product categories, quarter by quarter in 2023, ranked by the table.</summary>
-    Private Shared Function RunSampleTable(ByVal MySample As SamplePivotTable, ByRef MyData As RSData) As Cydalio.Win.OLAP.RankTrendTable
+    Friend Shared Function RunSampleTable(ByVal MySample As SamplePivotTable, ByRef MyData As RSData) As Cydalio.Win.OLAP.RankTrendTable
         Dim MyCube As Cydalio.Connectors.Olap.Cube = MySample.Table.QueryDataSource.Cube
         MyData = New RSData(MySample.Table.QueryDataSource)
         MyData.MeasureData.Add(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
