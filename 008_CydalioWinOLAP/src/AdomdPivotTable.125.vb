@@ -7,67 +7,6 @@ Partial Public Class AdomdPivotTable
     Inherits Cydalio.Win.OLAP.PivotTable
 
 #Region "Subs"
-    ''' <summary>
-    ''' Returns without action unless the sender's exact type is ToolStripMenuItem and its Tag's
-    ''' exact type is StaticCell, so subclasses of either are ignored.
-    ''' </summary>
-    Private Sub OnEditStaticCell(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        If MySender Is Nothing Then
-            Exit Sub
-        End If
-
-        'Only dealing with ToolStripMenuItem
-        If MySender.GetType Is GetType(ToolStripMenuItem) = False Then
-            Exit Sub
-        End If
-
-        Dim mySCell As StaticCell
-        Dim myMenuItem As ToolStripMenuItem = CType(MySender, ToolStripMenuItem)
-
-        If myMenuItem.Tag Is Nothing Then
-            Exit Sub
-        End If
-
-        If myMenuItem.Tag.GetType Is GetType(StaticCell) = False Then
-            Exit Sub
-        End If
-
-        mySCell = CType(myMenuItem.Tag, StaticCell)
-        Dim myPM As PivotMeasure = Me.GetStaticPivotMeasure(mySCell)
-        Dim myForm As New FormSnapShotCell(mySCell, myPM)
-
-        Try
-            myForm.ShowDialog(Me)
-
-            ' This loop runs at most once; each Exit While acts as a break, so nothing is written
-            ' back when the dialog reports no change.
-            While True
-                If myForm.IsChanged = False Then
-                    Exit While
-                End If
-
-                ' The grid cell at (MR, MC) always gets the formatted value, even when CV is not
-                ' numeric.
-                Me.SetCellValue(mySCell.MR, mySCell.MC, MyBase.GetMemberFormattedValue(myPM, CStr(mySCell.CV)))
-
-                'Validate the data type 
-                If IsNumeric(mySCell.CV) Then
-                    ' FCV is refreshed only for numeric values, so a non-numeric CV keeps its
-                    ' previous FCV.
-                    mySCell.FCV = CStr(MyBase.GetMemberFormattedValue(myPM, CStr(mySCell.CV)))
-                End If
-
-                Exit While
-            End While
-
-        Finally
-            ' The form is disposed even if ShowDialog throws.
-            If Not myForm Is Nothing Then
-                myForm.Dispose()
-            End If
-        End Try
-
-    End Sub
 
 
     ''' <summary>
