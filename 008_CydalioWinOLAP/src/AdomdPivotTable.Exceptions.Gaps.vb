@@ -29,8 +29,8 @@ Partial Public Class AdomdPivotTable
         Dim MyValue2 As Double = If(IsNumeric(MyException.Value2), CDbl(MyException.Value2), 0)
         Dim MyCount As Integer = CInt(Math.Floor(MyValue))
         If MyConnector = PivotExceptionConnector.TopPercent OrElse MyConnector = PivotExceptionConnector.BottomPercent Then MyCount = CInt(Math.Floor(MyCells.Count * MyValue / 100))
-        Dim MyStyle As CellStyle = Me.GetExceptionStyle(MyException.MaxName, MyException.Font, MyException.ForeColor, MyException.BackColor)
-        Dim MyStyle2 As CellStyle = Me.GetExceptionStyle(MyException.MinName, MyException.Font2, MyException.ForeColor2, MyException.BackColor2)
+        Dim MyStyle As CellStyle = Me.GetExceptionStyle(MyException.MinName, MyException.Font, MyException.ForeColor, MyException.BackColor)
+        Dim MyStyle2 As CellStyle = Me.GetExceptionStyle(MyException.MaxName, MyException.Font2, MyException.ForeColor2, MyException.BackColor2)
         MyException.ExceptionCells.Clear()
         For MyIndex As Integer = 0 To MyCells.Count - 1
             Dim MyCellValue As Double = MyCells(MyIndex).Value
@@ -57,6 +57,26 @@ Partial Public Class AdomdPivotTable
             Me.SetCellStyle(MyCells(MyIndex).Row, MyCells(MyIndex).Column, If(MyIsAbove, MyStyle2, MyStyle))
             MyException.ExceptionCells.Add(MyCells(MyIndex))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' A new exception of the measure (the exception menu's custom item): the exceptions dialog asks for
+    ''' it, and once accepted it joins the measure's exceptions and highlights its cells, as .7.Other's
+    ''' AddAnException did.
+    ''' </summary>
+    Private Sub CreateException(ByVal MyPivotMeasure As PivotMeasure)
+        If MyPivotMeasure Is Nothing Then Exit Sub
+        Dim MyException As PivotException = Nothing
+        Using MyDialog As New Cydalio.Win.OLAP.Source.DialogExceptions(MyPivotMeasure, Me.ColorSchema)
+            MyDialog.ShowDialog(Me)
+            If MyDialog.DialogOk Then MyException = MyDialog.PivotException
+        End Using
+        If MyException Is Nothing Then Exit Sub
+        MyPivotMeasure.PivotExceptions.Add(MyException)
+        Me.BeginUpdate()
+        Me.DisplayExceptions(MyPivotMeasure, MyException)
+        Me.EndUpdate()
+        Me.OnPropertyChanged(Me, PivotTableEvents.Exception_Added, MyPivotMeasure)
     End Sub
 
     ''' <summary>The grid style of an exception's highlight, with the exception's font and colours where it has them.</summary>

@@ -485,6 +485,8 @@ Partial Public Class AdomdPivotTable
                 Me.Invalidate()
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
+            Case PivotTableOperations.Exception_Create
+                Me.CreateException(TryCast(MyObject, Cydalio.Olap.Data.PivotMeasure))
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter

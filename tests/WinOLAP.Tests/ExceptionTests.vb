@@ -17,7 +17,7 @@ Public Class ExceptionTests
         Dim MyValues As New List(Of Double)
         For MyRow As Integer = MyTable.Rows.Fixed To MyTable.Rows.Count - 1
             Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = MyTable.GetCellStyle(MyRow, MyTable.Cols.Fixed)
-            If MyStyle IsNot Nothing AndAlso MyStyle.Name = MyException.MaxName Then MyValues.Add(CDbl(MyTable.GetCellValue(MyRow, MyTable.Cols.Fixed)))
+            If MyStyle IsNot Nothing AndAlso MyStyle.Name = MyException.MinName Then MyValues.Add(CDbl(MyTable.GetCellValue(MyRow, MyTable.Cols.Fixed)))
         Next
         Return MyValues.OrderByDescending(Function(v) v).ToArray()
     End Function
@@ -45,6 +45,35 @@ Public Class ExceptionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheMenusCustomItemTakesTheRuleTheDialogGives()
+        Using MyForm As New Form(), MySample As New SamplePivotTable(ProductQuantities, MyForm)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyMeasure As PivotMeasure = MyTable.PivotMeasures.Single()
+            Dim MyMenu As New ToolStripMenuItem("Exceptions")
+            GetType(AdomdPivotTable).GetMethod("PrepareExceptionsMenus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTable, {MyMenu, AdomdPivotCell.CreateInstance(CType(MyTable, AdomdPivotTable), MyTable.Rows.Fixed, MyTable.Cols.Fixed)})
+            ' The dialog is modal: a timer asks it for the top 2 cells and presses OK once it is shown.
+            Dim MyTimer As New Timer With {.Interval = 50}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyDialog = Application.OpenForms.OfType(Of Cydalio.Win.OLAP.Source.DialogExceptions)().FirstOrDefault()
+                                         If MyDialog Is Nothing OrElse Not MyDialog.Visible Then Return
+                                         MyTimer.Stop()
+                                         Dim MyItems = MyDialog.Controls.Find("MainInputPanel", True).OfType(Of C1.Win.C1InputPanel.C1InputPanel)().Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)()
+                                         CType(MyItems.Single(Function(i) i.Name = "RBTop"), C1.Win.C1InputPanel.InputRadioButton).Checked = True
+                                         CType(MyItems.Single(Function(i) i.Name = "C1Value"), C1.Win.C1InputPanel.InputNumericBox).Value = 2
+                                         MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                     End Sub
+            MyTimer.Start()
+            MyMenu.DropDownItems(MyMenu.DropDownItems.Count - 1).PerformClick()
+            MyTimer.Dispose()
+
+            Dim MyException As PivotException = MyMeasure.PivotExceptions.Single()
+            Assert.Equal("Highlight 1", MyException.Name)
+            Assert.Equal(PivotExceptionConnector.PEC_Top, MyException.Connector)
+            Assert.Equal({47.0, 35.0}, Highlighted(MyTable, MyException))
+        End Using
+    End Sub
+
     ''' <summary>The quantities are 47, 35, 33, 25 and 22 (average 32.4); the ranks are those of the cells to highlight, greatest first.</summary>
     <Theory>
     <InlineData(PivotExceptionConnector.PEC_Top, 2, "0,1")>
@@ -66,7 +95,7 @@ Public Class ExceptionTests
 
             Dim MyExpected As Double() = MyRanks.Split({","c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(i) MyValues(CInt(i))).ToArray()
             Assert.Equal(MyExpected, Highlighted(MyTable, MyException))
-            Assert.Equal(Color.Yellow.ToArgb(), MyTable.Styles(MyException.MaxName).BackColor.ToArgb())
+            Assert.Equal(Color.Yellow.ToArgb(), MyTable.Styles(MyException.MinName).BackColor.ToArgb())
         End Using
     End Sub
 

@@ -28,11 +28,10 @@ Partial Public Class DialogExceptions
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        ' Start the thresholds near the ends of the Double range (limit about 1.8E+308). They are
-        ' set before InitializeGUI and InitializeControls, so both run with these values already
-        ' in place.
-        Me.txtMinimumValue.Value = -1.0E+300
-        Me.txtMaximumValue.Value = 1.0E+300
+        ' The value box takes the whole Decimal range. It is set before InitializeGUI and
+        ' InitializeControls, so both run with this range already in place.
+        Me.C1Value.Minimum = Decimal.MinValue
+        Me.C1Value.Maximum = Decimal.MaxValue
         ' mvarFirstPass is False only while InitializeGUI runs and True from then on, including
         ' during InitializeControls.
         mvarFirstPass = False
@@ -42,7 +41,7 @@ Partial Public Class DialogExceptions
         InitializeControls(MyPivotMeasure)
 
         ' The colour schema is applied last, after the controls have been filled from the measure.
-        SetColorSchema(myColorSchema)
+        SetColorSchema(Me, myColorSchema)
 
     End Sub
 #End Region

@@ -297,9 +297,6 @@ Partial Public Class DialogExceptions
         DirectCast(target, DialogExceptions).InitializeComponent()
     End Sub
 
-    Friend Shared Sub CallSetLocalization(ByVal target As Object)
-        DirectCast(target, DialogExceptions).SetLocalization()
-    End Sub
 
     Friend Shared Function GetFormText(ByVal target As Object) As Object
         Return DirectCast(target, System.Windows.Forms.Form).Text
@@ -333,13 +330,7 @@ Partial Public Class DialogExceptions
         DirectCast(target, C1.Win.C1InputPanel.InputNumericBox).Maximum = value
     End Sub
 
-    Friend Shared Sub CallInitializeControls(ByVal target As Object)
-        DirectCast(target, DialogExceptions).InitializeControls()
-    End Sub
 
-    Friend Shared Sub CallUpdateButtonStatus(ByVal target As Object)
-        DirectCast(target, DialogExceptions).UpdateButtonStatus()
-    End Sub
 
     ''' <summary>
     ''' With KeyPreview True, the form gets KeyDown before the focused control, which lets a
@@ -357,13 +348,6 @@ Partial Public Class DialogExceptions
         Return DirectCast(exception, PivotException).Name
     End Function
 
-    ''' <summary>
-    ''' The PivotException cast makes this call pick the InitializeControls overload that takes an
-    ''' exception, not the parameterless one used by CallInitializeControls.
-    ''' </summary>
-    Friend Shared Sub CallInitializeControlsWithException(ByVal target As Object, ByVal exception As Object)
-        DirectCast(target, DialogExceptions).InitializeControls(DirectCast(exception, PivotException))
-    End Sub
 
     Friend Shared Function GetRadioButtonChecked(ByVal target As Object) As Boolean
         Return DirectCast(target, C1.Win.C1InputPanel.InputRadioButton).Checked
@@ -373,9 +357,6 @@ Partial Public Class DialogExceptions
         Return DirectCast(target, C1.Win.C1InputPanel.InputNumericBox).Text
     End Function
 
-    Friend Shared Function CallIsNumericVariant(ByVal target As Object, ByVal value As Object) As Boolean
-        Return DirectCast(target, DialogExceptions).IsNumericVariant(value)
-    End Function
 
     ''' <summary>
     ''' CDbl on a String parses with the current culture, so "1,5" reads as 1.5 where the comma is
