@@ -52,13 +52,26 @@ Public Class ExceptionTests
             Dim MyMeasure As PivotMeasure = MyTable.PivotMeasures.Single()
             Dim MyMenu As New ToolStripMenuItem("Exceptions")
             GetType(AdomdPivotTable).GetMethod("PrepareExceptionsMenus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTable, {MyMenu, AdomdPivotCell.CreateInstance(CType(MyTable, AdomdPivotTable), MyTable.Rows.Fixed, MyTable.Cols.Fixed)})
-            ' The dialog is modal: a timer asks it for the top 2 cells and presses OK once it is shown.
+            ' The dialog is modal: a timer asks it for the top 2 cells in red and presses OK once it is shown.
             Dim MyTimer As New Timer With {.Interval = 50}
             AddHandler MyTimer.Tick, Sub()
                                          Dim MyDialog = Application.OpenForms.OfType(Of Cydalio.Win.OLAP.Source.DialogExceptions)().FirstOrDefault()
                                          If MyDialog Is Nothing OrElse Not MyDialog.Visible Then Return
                                          MyTimer.Stop()
                                          Dim MyItems = MyDialog.Controls.Find("MainInputPanel", True).OfType(Of C1.Win.C1InputPanel.C1InputPanel)().Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)()
+                                         ' The first highlight's back colour is picked: a second timer answers the colour dialog with red.
+                                         Dim MyColors As ColorDialog = CType(GetType(Cydalio.Win.OLAP.Source.DialogExceptions).GetProperty("ColorDialog1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyDialog), ColorDialog)
+                                         Dim MyPicker As New Timer With {.Interval = 50}
+                                         AddHandler MyPicker.Tick, Sub()
+                                                                       Dim MyPickerForm = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot MyDialog AndAlso f IsNot MyForm AndAlso f.Visible)
+                                                                       If MyPickerForm Is Nothing Then Return
+                                                                       MyPicker.Stop()
+                                                                       MyColors.Color = Color.Red
+                                                                       MyPickerForm.DialogResult = DialogResult.OK
+                                                                   End Sub
+                                         MyPicker.Start()
+                                         CType(MyItems.Single(Function(i) i.Name = "btnSelectMinimumBackColor"), C1.Win.C1InputPanel.InputButton).PerformClick()
+                                         MyPicker.Dispose()
                                          CType(MyItems.Single(Function(i) i.Name = "RBTop"), C1.Win.C1InputPanel.InputRadioButton).Checked = True
                                          CType(MyItems.Single(Function(i) i.Name = "C1Value"), C1.Win.C1InputPanel.InputNumericBox).Value = 2
                                          MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
@@ -71,6 +84,7 @@ Public Class ExceptionTests
             Assert.Equal("Highlight 1", MyException.Name)
             Assert.Equal(PivotExceptionConnector.PEC_Top, MyException.Connector)
             Assert.Equal({47.0, 35.0}, Highlighted(MyTable, MyException))
+            Assert.Equal(Color.Red.ToArgb(), MyTable.Styles(MyException.MinName).BackColor.ToArgb())
         End Using
     End Sub
 

@@ -92,5 +92,74 @@ Partial Public Class DialogExceptions
     End Property
 #End Region
 
+    Private Sub OnLabelSelectMaximumBorderColorHeader(ByVal sender As Object, ByVal e As EventArgs)
+        Dim blnResult As Boolean
+
+        ' ColorDialog1 is shared by every colour handler, so it is seeded with this colour
+        ' each time; otherwise it would open on the last colour picked elsewhere.
+        ColorDialog1.FullOpen = True
+        ColorDialog1.Color = txtMaximumBorderColor.BackColor
+
+        blnResult = (ColorDialog1.ShowDialog() = DialogResult.OK)
+
+        ' Only OK copies the colour back and calls SetChanged; a cancelled dialog leaves the
+        ' stored colour and the change state untouched.
+        If blnResult Then
+            txtMaximumBorderColor.BackColor = ColorDialog1.Color
+            SetChanged()
+        End If
+    End Sub
+    Private Sub OnLabelSelectMinimumFontHeader(ByVal sender As Object, ByVal e As EventArgs)
+        Dim blnResult As Boolean
+
+        FontDialog1.Font = txtMinimumFont.Font
+        ' Any result except Cancel is taken as acceptance.
+        blnResult = (FontDialog1.ShowDialog <> DialogResult.Cancel)
+
+        If blnResult Then
+            ' The label shows only the family name; the style and size are kept in Font on the
+            ' next line.
+            txtMinimumFont.Text = FontDialog1.Font.FontFamily.Name
+            txtMinimumFont.Font = FontDialog1.Font
+            SetChanged()
+        End If
+    End Sub
+    Private Sub OnLabelSelectMinimumbackColorHeader(ByVal sender As Object, ByVal e As EventArgs)
+        Dim blnResult As Boolean
+
+        ColorDialog1.FullOpen = True
+        ColorDialog1.Color = txtMinimumBackColor.BackColor
+        blnResult = (ColorDialog1.ShowDialog = DialogResult.OK)
+
+        If blnResult Then
+            txtMinimumBackColor.BackColor = ColorDialog1.Color
+            SetChanged()
+        End If
+    End Sub
+    Private Sub OnLabelSelectMinimumForeColorHeader(ByVal sender As Object, ByVal e As EventArgs)
+        Dim blnResult As Boolean
+
+        ColorDialog1.FullOpen = True
+        ColorDialog1.Color = txtMinimumForeColor.BackColor
+        blnResult = (ColorDialog1.ShowDialog = DialogResult.OK)
+
+        If blnResult Then
+            txtMinimumForeColor.BackColor = ColorDialog1.Color
+            SetChanged()
+        End If
+    End Sub
+    Private Sub OnLabelSelectMinimumBorderColorHeader(ByVal sender As Object, ByVal e As EventArgs)
+        Dim blnResult As Boolean
+
+        ColorDialog1.FullOpen = True
+        ColorDialog1.Color = txtMinimumBorderColor.BackColor
+        blnResult = (ColorDialog1.ShowDialog = DialogResult.OK)
+
+        If blnResult Then
+            txtMinimumBorderColor.BackColor = ColorDialog1.Color
+            SetChanged()
+        End If
+    End Sub
+
 End Class
 End Namespace

@@ -9,11 +9,25 @@ Namespace Win.OLAP.Source
     Partial Public Class DialogExceptions
         Inherits C1.Win.C1Ribbon.C1RibbonForm
 
-        ''' <summary>Wires the status bar's buttons; the second value box takes the whole Decimal range, as the first.</summary>
+        ''' <summary>
+        ''' Wires the status bar's buttons and each highlight's font and colour pickers; a fore colour
+        ''' swatch starts as its preview's text colour; the second value box takes the whole Decimal
+        ''' range, as the first.
+        ''' </summary>
         Private Sub InitializeGUI()
             AddRibbonButtonClick(ButtonOK, New EventHandler(AddressOf OnButtonOkClick))
             AddRibbonButtonClick(ButtonCancel, New EventHandler(AddressOf OnButtonCancelClick))
             AddRibbonButtonClick(ButtonHelp, New EventHandler(AddressOf OnButtonHelpClick))
+            AddInputComponentClick(btnSelectMinimumFont, New EventHandler(AddressOf OnLabelSelectMinimumFontHeader))
+            AddInputComponentClick(btnSelectMinimumBackColor, New EventHandler(AddressOf OnLabelSelectMinimumbackColorHeader))
+            AddInputComponentClick(btnSelectMinimumForeColor, New EventHandler(AddressOf OnLabelSelectMinimumForeColorHeader))
+            AddInputComponentClick(btnSelectMinimumBorderColor, New EventHandler(AddressOf OnLabelSelectMinimumBorderColorHeader))
+            AddInputComponentClick(btnSelectMaximumFont, New EventHandler(AddressOf OnLabelSelectMaximumFontHeader))
+            AddInputComponentClick(btnSelectMaximumBackColor, New EventHandler(AddressOf OnLabelSelectMaximumbackColorHeader))
+            AddInputComponentClick(btnSelectMaximumForeColor, New EventHandler(AddressOf OnLabelSelectMaximumForeColorHeader))
+            AddInputComponentClick(btnSelectMaximumBorderColor, New EventHandler(AddressOf OnLabelSelectMaximumBorderColorHeader))
+            Me.txtMinimumForeColor.BackColor = Me.txtPreviewMinimum.ForeColor
+            Me.txtMaximumForeColor.BackColor = Me.txtPreviewMaximum.ForeColor
             Me.C1Value2.Minimum = Decimal.MinValue
             Me.C1Value2.Maximum = Decimal.MaxValue
             Me.KeyPreview = True
@@ -47,6 +61,16 @@ Namespace Win.OLAP.Source
                 Return mvarException
             End Get
         End Property
+
+        ''' <summary>A picked font or colour shows in its highlight's preview (the swatches keep even a fore colour as their back colour).</summary>
+        Private Sub SetChanged()
+            Me.txtPreviewMinimum.Font = Me.txtMinimumFont.Font
+            Me.txtPreviewMinimum.BackColor = Me.txtMinimumBackColor.BackColor
+            Me.txtPreviewMinimum.ForeColor = Me.txtMinimumForeColor.BackColor
+            Me.txtPreviewMaximum.Font = Me.txtMaximumFont.Font
+            Me.txtPreviewMaximum.BackColor = Me.txtMaximumBackColor.BackColor
+            Me.txtPreviewMaximum.ForeColor = Me.txtMaximumForeColor.BackColor
+        End Sub
 
         ''' <summary>OK needs a name no other exception of the measure has; the dialog then closes accepted.</summary>
         Private Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
