@@ -30,7 +30,7 @@ Partial Public Class AdomdPivotTable
 
         ' Raised before the note is read, so handlers can fill in or replace the Tag; the Tag
         ' is therefore checked again afterwards.
-        OnPropertyChanged(Me, PivotTableEvents.AddCellNote, menuItem.Tag)
+        OnPropertyChanged(Me, PivotTableEvents.AddComments, menuItem.Tag)
 
         If Not menuItem.Tag Is Nothing Then
             If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
@@ -40,24 +40,24 @@ Partial Public Class AdomdPivotTable
         End If
 
         ' An empty note text stores nothing, so it acts as a cancel.
-        If String.IsNullOrEmpty(pivotCellNote.NoteText) Then
+        If String.IsNullOrEmpty(pivotCellNote.Comments) Then
             Exit Sub
         End If
 
-        CellObect = Me.GetCellObject(pivotCellNote.Row, pivotCellNote.Column)
+        CellObect = Me.GetUserData(pivotCellNote.Row, pivotCellNote.Col)
         If CellObect Is Nothing Then Return
 
         ' The first matching case wins; a cell of any other type gets no note.
         Select Case True
             Case CellObect.GetType Is GetType(StaticCell)
                 ' A static cell without a static result has nowhere to keep the note.
-                If Me.StaticResult Is Nothing Then Return
-                Me.StaticResult.CellNotes.Add(pivotCellNote)
-                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+                If Me.PivotData Is Nothing Then Return
+                Me.PivotData.PivotCellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Col)
 
             Case CellObect.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell)
-                Me.AdomdResult.CellNotes.Add(pivotCellNote)
-                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+                Me.PivotData.PivotCellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Col)
         End Select
 
     End Sub
@@ -80,7 +80,7 @@ Partial Public Class AdomdPivotTable
 
         ' Raised before the note is read, as in OnAddCellNote, so the Tag is checked again
         ' afterwards.
-        OnPropertyChanged(Me, PivotTableEvents.EditCellNote, menuItem.Tag)
+        OnPropertyChanged(Me, PivotTableEvents.EditComments, menuItem.Tag)
 
         If Not menuItem.Tag Is Nothing Then
             If Not menuItem.Tag.GetType() Is GetType(PivotCellNote) Then Return
@@ -89,23 +89,23 @@ Partial Public Class AdomdPivotTable
             Return
         End If
 
-        If String.IsNullOrEmpty(pivotCellNote.NoteText) Then
+        If String.IsNullOrEmpty(pivotCellNote.Comments) Then
             Exit Sub
         End If
 
-        CellObect = Me.GetCellObject(pivotCellNote.Row, pivotCellNote.Column)
+        CellObect = Me.GetUserData(pivotCellNote.Row, pivotCellNote.Col)
         If CellObect Is Nothing Then Return
 
         ' Stored and refreshed the same way as in OnAddCellNote.
         Select Case True
             Case CellObect.GetType Is GetType(StaticCell)
-                If Me.StaticResult Is Nothing Then Return
-                Me.StaticResult.CellNotes.Add(pivotCellNote)
-                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+                If Me.PivotData Is Nothing Then Return
+                Me.PivotData.PivotCellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Col)
 
             Case CellObect.GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell)
-                Me.AdomdResult.CellNotes.Add(pivotCellNote)
-                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Column)
+                Me.PivotData.PivotCellNotes.Add(pivotCellNote)
+                Me.RefreshCell(pivotCellNote.Row, pivotCellNote.Col)
         End Select
 
     End Sub
@@ -131,19 +131,19 @@ Partial Public Class AdomdPivotTable
             'pivot measure value
             If ActiveCell Is Nothing Then Return
             ' With no measure at this cell the note gets neither a value nor members.
-            MyPivotCellNote.Value = ActiveCell.Value
+            MyPivotCellNote.PivotMeasure = ActiveCell.Name
 
-            HZDimensionCount = Me.ColumnDimensionCount
-            VTDimensionCount = Me.RowDimensionCount
+            HZDimensionCount = Me.Rows.Fixed
+            VTDimensionCount = Me.Cols.Fixed
 
             ' With no column dimensions, row members are not collected either.
             If HZDimensionCount <= 0 Then Return
 
             'hz dimensions value
             For i = 0 To HZDimensionCount - 1
-                If Not Me.GetCellObject(i, MyColumn) Is Nothing Then
-                    If Me.GetCellObject(i, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
-                        newMember = DirectCast(Me.GetCellObject(i, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
+                If Not Me.GetUserData(i, MyColumn) Is Nothing Then
+                    If Me.GetUserData(i, MyColumn).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        newMember = DirectCast(Me.GetUserData(i, MyColumn), Microsoft.AnalysisServices.AdomdClient.Member)
                         ' Measures members are skipped, so only dimension members identify the
                         ' cell.
                         If newMember.LevelName.Equals("[Measures].[MeasuresLevel]") Then
@@ -159,9 +159,9 @@ Partial Public Class AdomdPivotTable
 
             'vt dimensions member value
             For j = 0 To VTDimensionCount - 1
-                If Not Me.GetCellObject(MyRow, j) Is Nothing Then
-                    If Me.GetCellObject(MyRow, j).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
-                        newMember = DirectCast(Me.GetCellObject(MyRow, j), Microsoft.AnalysisServices.AdomdClient.Member)
+                If Not Me.GetUserData(MyRow, j) Is Nothing Then
+                    If Me.GetUserData(MyRow, j).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
+                        newMember = DirectCast(Me.GetUserData(MyRow, j), Microsoft.AnalysisServices.AdomdClient.Member)
                         If newMember.LevelName.Equals("[Measures].[MeasuresLevel]") Then
                             'ignore measures member
                         Else

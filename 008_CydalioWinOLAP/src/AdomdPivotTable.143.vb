@@ -14,17 +14,17 @@ Partial Public Class AdomdPivotTable
     Protected Overrides Sub OnMeMouseLeaveCell(ByVal sender As Object, ByVal e As RowColEventArgs)
         Dim blnIsNoteDefined As Boolean
 
-        blnIsNoteDefined = Not Me.ShowCellNotes
+        blnIsNoteDefined = Not Me.ShowToolTips
         If blnIsNoteDefined Then
             Exit Sub
         End If
 
-        blnIsNoteDefined = (Me.CellNoteToolTip Is Nothing)
+        blnIsNoteDefined = (Me.C1SuperTooltip Is Nothing)
         If blnIsNoteDefined Then
             Exit Sub
         End If
 
-        Me.CellNoteToolTip.Hide(Me)
+        Me.C1SuperTooltip.Hide(Me)
 
         ' Reads the field, not the CellNote property, so leaving a cell never creates a note just
         ' to hide it.

@@ -21,21 +21,21 @@ Partial Public Class AdomdPivotTable
             mvarCN = mnuItem.Tag
             ' The grid note is cleared before the lists change, so it stays cleared even if the
             ' list update throws.
-            Me.ClearCellNote(mvarCN.RowIndex, mvarCN.ColumnIndex)
+            Me.ClearCellNote(mvarCN.Row, mvarCN.Col)
             mvarAsCell = False
-            If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                If Me.PivotCellNotes Is Nothing Then
+            If Me.QueryUsageMode = QueryUsageMode.OLAP Then
+                If Me.PivotData.PivotCellNotes Is Nothing Then
                     mvarAsCell = True
                 Else
-                    If Me.PivotCellNotes.Count <= 0 Then
+                    If Me.PivotData.PivotCellNotes.Count <= 0 Then
                         mvarAsCell = True
                     End If
                 End If
             Else
-                If Me.PivotDefinition.CellNotes Is Nothing Then
+                If Me.PivotData.PivotCellNotes Is Nothing Then
                     mvarAsCell = True
                 Else
-                    If Me.PivotDefinition.CellNotes.Count <= 0 Then
+                    If Me.PivotData.PivotCellNotes.Count <= 0 Then
                         mvarAsCell = True
                     End If
                 End If
@@ -43,20 +43,20 @@ Partial Public Class AdomdPivotTable
             ' When the mode's list is missing or empty, the tagged note itself is removed.
             ' Otherwise the note is looked up again by its grid position.
             If mvarAsCell = True Then
-                If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                    Me.PivotCellNotes.Remove(mvarCN)
+                If Me.QueryUsageMode = QueryUsageMode.OLAP Then
+                    Me.PivotData.PivotCellNotes.Remove(mvarCN)
                 Else
-                    Me.PivotDefinition.CellNotes.Remove(mvarCN)
+                    Me.PivotData.PivotCellNotes.Remove(mvarCN)
                 End If
             Else
                 Dim mvarCellNote As PivotCellNote
                 ' GetPivotCellNote takes the column index first, then the row.
-                mvarCellNote = Me.GetPivotCellNote(mvarCN.ColumnIndex, mvarCN.RowIndex)
+                mvarCellNote = Me.GetPivotCellNote(mvarCN.Col, mvarCN.Row)
                 If Not mvarCellNote Is Nothing Then
-                    If Me.QueryUsageMode = QueryUsageMode.OLAPBased Then
-                        Me.PivotCellNotes.Remove(mvarCellNote)
+                    If Me.QueryUsageMode = QueryUsageMode.OLAP Then
+                        Me.PivotData.PivotCellNotes.Remove(mvarCellNote)
                     Else
-                        Me.PivotDefinition.CellNotes.Remove(mvarCellNote)
+                        Me.PivotData.PivotCellNotes.Remove(mvarCellNote)
                     End If
                 End If
             End If

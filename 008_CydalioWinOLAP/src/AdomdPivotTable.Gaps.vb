@@ -306,8 +306,9 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
-    ''' The measure's values as a grid for the 3D graph: one row a table row, one column a data
-    ''' column of the measure, headed by their header captions.
+    ''' The measure's values as a grid for the 3D graph: one row a data column of the measure, one
+    ''' column a table row, headed by their header captions; each label's index is its grid column or
+    ''' row, where the graph's mouse handlers read the cell under a point.
     ''' </summary>
     Public Overrides Function GetPivotGraphData3D(ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Cydalio.Olap.Data.PivotGraph3DData
         If MyPivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Return Nothing
@@ -315,18 +316,18 @@ Partial Public Class AdomdPivotTable
         Dim MyRows As Integer = Me.Rows.Count - mvarStartRow
         If MyColumns.Count = 0 OrElse MyRows <= 0 Then Return Nothing
         Dim MyData As Cydalio.Olap.Data.PivotGraph3DData = Cydalio.Olap.Data.PivotGraph3DData.CreateInstance()
-        MyData.PrepareGraphData(MyRows, MyColumns.Count)
+        MyData.PrepareGraphData(MyColumns.Count, MyRows)
         For MyIndex As Integer = 0 To MyColumns.Count - 1
             Dim MyColumn As Integer = MyColumns(MyIndex)
-            MyData.Legends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))), MyColumn.ToString(), MyIndex + 1))
+            MyData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))), MyColumn.ToString(), MyColumn))
         Next
         For MyPoint As Integer = 0 To MyRows - 1
             Dim MyRow As Integer = mvarStartRow + MyPoint
-            MyData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyPoint + 1))
+            MyData.Legends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyRow))
             For MyIndex As Integer = 0 To MyColumns.Count - 1
                 Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MyIndex) - mvarStartColumn, MyPoint)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
-                MyData.Data.SetValue(MyValue, MyPoint + 1, MyIndex + 1)
+                MyData.Data.SetValue(MyValue, MyIndex + 1, MyPoint + 1)
                 MyData.Max = Math.Max(MyData.Max, MyValue)
             Next
         Next
@@ -335,8 +336,9 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The graph data of the given measures (the second data of the graph for the secondary ones): one
-    ''' series for each data column holding one of them, named by the column's headers, one point for
-    ''' each data row, labelled by the row's headers, and the least and greatest value.
+    ''' series for each data row, named by the row's headers, one point for each data column holding
+    ''' one of them, labelled by the column's headers, and the least and greatest value. Each label's
+    ''' index is its grid row or column, where the graph's mouse handlers read the cell under a point.
     ''' </summary>
     Private Sub FillPivotGraphData(ByVal MyPivotGraphData As Cydalio.Olap.Data.PivotGraphData, ByVal MyMeasures As Cydalio.Olap.Data.PivotMeasures, ByVal MySecondary As Boolean)
         If MyMeasures Is Nothing OrElse MyMeasures.Count = 0 OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
@@ -349,17 +351,17 @@ Partial Public Class AdomdPivotTable
                 End If
             Next
         Next
-        Dim MyPoints As Integer = Me.Rows.Count - mvarStartRow
-        If MyColumns.Count = 0 OrElse MyPoints <= 0 Then Exit Sub
-        If MySecondary Then MyPivotGraphData.PrepareDataArray2(MyColumns.Count, MyPoints) Else MyPivotGraphData.PrepareDataArray(MyColumns.Count, MyPoints)
+        Dim MySeriesCount As Integer = Me.Rows.Count - mvarStartRow
+        If MyColumns.Count = 0 OrElse MySeriesCount <= 0 Then Exit Sub
+        If MySecondary Then MyPivotGraphData.PrepareDataArray2(MySeriesCount, MyColumns.Count) Else MyPivotGraphData.PrepareDataArray(MySeriesCount, MyColumns.Count)
         Dim MyData As Array = If(MySecondary, MyPivotGraphData.Data2, MyPivotGraphData.Data)
         Dim MyLegends As Cydalio.Olap.Data.PivotGraphLabels = If(MySecondary, MyPivotGraphData.Legends2, MyPivotGraphData.Legends)
         Dim MyMin As Double = Double.MaxValue, MyMax As Double = Double.MinValue
-        For MySeries As Integer = 0 To MyColumns.Count - 1
-            Dim MyCaption As String = String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumns(MySeries)))))
-            MyLegends.Add(New Cydalio.Olap.Data.PivotGraphLabel(MyCaption, MyColumns(MySeries).ToString(), MySeries + 1))
-            For MyPoint As Integer = 0 To MyPoints - 1
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MySeries) - mvarStartColumn, MyPoint)
+        For MySeries As Integer = 0 To MySeriesCount - 1
+            Dim MyRow As Integer = mvarStartRow + MySeries
+            MyLegends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyRow))
+            For MyPoint As Integer = 0 To MyColumns.Count - 1
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MyPoint) - mvarStartColumn, MySeries)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
                 MyData.SetValue(MyValue, MySeries + 1, MyPoint + 1)
                 MyMin = Math.Min(MyMin, MyValue)
@@ -370,9 +372,8 @@ Partial Public Class AdomdPivotTable
             MyPivotGraphData.MinY2 = MyMin
             MyPivotGraphData.MaxY2 = MyMax
         Else
-            For MyPoint As Integer = 0 To MyPoints - 1
-                Dim MyRow As Integer = mvarStartRow + MyPoint
-                MyPivotGraphData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyPoint + 1))
+            For Each MyColumn As Integer In MyColumns
+                MyPivotGraphData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))), MyColumn.ToString(), MyColumn))
             Next
             MyPivotGraphData.MinY = MyMin
             MyPivotGraphData.MaxY = MyMax
@@ -784,10 +785,16 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' Entering a data cell gives the table its tooltip (when the host form shows tooltips): the
-    ''' cell's measure, value and row and column members (GetToolStripString); other cells have none.
+    ''' cell's note over the cell when it has one (GetCellNoteAtMouse), else the cell's measure,
+    ''' value and row and column members (GetToolStripString); other cells have none.
     ''' </summary>
     Protected Overrides Sub OnMeMouseEnterCell(ByVal MySender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
         If Not Me.ShowToolTips OrElse Me.C1SuperTooltip Is Nothing OrElse e.Row < 0 OrElse e.Col < 0 Then Exit Sub
+        Dim MyNote As CellNote = Me.GetCellNoteAtMouse()
+        If MyNote IsNot Nothing Then
+            MyNote.NoteRect = Me.RectangleToScreen(Me.GetCellRect(e.Row, e.Col))
+            Exit Sub
+        End If
         Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = TryCast(Me.GetUserData(e.Row, e.Col), Microsoft.AnalysisServices.AdomdClient.Cell)
         Me.C1SuperTooltip.SetToolTip(Me, If(MyCell Is Nothing, String.Empty, Me.GetToolStripString(MyCell, e.Row, e.Col)))
     End Sub

@@ -29,4 +29,30 @@ Partial Public Class AdomdPivotTable
 
 #End Region
 
+#Region " Cell notes "
+
+    ''' <summary>Whether a grid cell carries a note of the pivot data (the popup menu's edit/remove items, RefreshCell).</summary>
+    Private Function HasCellNote(ByVal MyRow As Integer, ByVal MyColumn As Integer) As Boolean
+        Return Me.PivotData IsNot Nothing AndAlso Me.PivotData.PivotCellNotes.Item(MyRow, MyColumn) IsNot Nothing
+    End Function
+
+    ''' <summary>The note of a grid cell (column first, as .144 asks), Nothing when it has none.</summary>
+    Private Function GetPivotCellNote(ByVal MyColumn As Integer, ByVal MyRow As Integer) As Cydalio.Olap.Data.PivotCellNote
+        If Me.PivotData Is Nothing Then Return Nothing
+        Return Me.PivotData.PivotCellNotes.Item(MyRow, MyColumn)
+    End Function
+
+    ''' <summary>After a note is added or edited: a cell with a note takes the note style.</summary>
+    Private Sub RefreshCell(ByVal MyRow As Integer, ByVal MyColumn As Integer)
+        Me.SetCellStyle(MyRow, MyColumn, If(Me.HasCellNote(MyRow, MyColumn), Me.Styles.Add("DataStyleCellNote"), Nothing))
+    End Sub
+
+    ''' <summary>Before a note is removed: the cell loses the note style and a shown note is hidden.</summary>
+    Private Sub ClearCellNote(ByVal MyRow As Integer, ByVal MyColumn As Integer)
+        Me.SetCellStyle(MyRow, MyColumn, CType(Nothing, C1.Win.C1FlexGrid.CellStyle))
+        If mvarCellNote IsNot Nothing Then mvarCellNote.Hide()
+    End Sub
+
+#End Region
+
 End Class
