@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
 
             Case Keys.F
                 ' The filter dialog opens only in normal query mode.
-                If Me.ActionMode <> QueryUsageMode.Normal Then Exit Sub
+                If Me.QueryUsageMode <> QueryUsageMode.Normal Then Exit Sub
 
                 CurrentObject = Me.GetUserData(Me.Row, Me.Col)
                 If CurrentObject Is Nothing Then Exit Sub
@@ -54,10 +54,10 @@ Partial Public Class AdomdPivotTable
                         CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Level).Hierarchy
 
                     Case CurrentObject.GetType Is GetType(Connectors.Olap.Member)
-                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Member).ParentHierarchy
+                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Member).Hierarchy
 
                     Case CurrentObject.GetType Is GetType(Connectors.Olap.Measure)
-                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Measure).ParentHierarchy
+                        CurrentHierarchy = CType(CurrentObject, Connectors.Olap.Measure).Hierarchy
 
                 End Select
 

@@ -4,9 +4,8 @@ Partial Public Class AdomdPivotTable
 #Region " Right-click menus "
 
     ''' <summary>
-    ''' A right-click on the grid: on a row header holding a member, the menu of that row's
-    ''' members (OnShowPopupMenuForMembers: isolate, remove, drill); the menu shows at the mouse
-    ''' when it has items.
+    ''' A right-click on the grid: on a row header holding a member, the menu of that row's members
+    ''' (OnShowPopupMenuForMembers: isolate, remove, drill), shown at the mouse when it has items.
     ''' </summary>
     Protected Overrides Sub OnGridRightMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         If Me.IsBusy OrElse Me.MouseRow < 0 OrElse Me.MouseCol < 0 Then Exit Sub
@@ -14,8 +13,8 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Clear()
         If TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Member AndAlso MyRow >= Me.Rows.Fixed AndAlso MyCol < Me.Cols.Fixed Then
             Me.OnShowPopupMenuForMembers(MyRow, Me.PopupMenu, True)
+            If Me.PopupMenu.Items.Count > 0 Then Me.PopupMenu.Show(Me, e.Location)
         End If
-        If Me.PopupMenu.Items.Count > 0 Then Me.PopupMenu.Show(Me, e.Location)
     End Sub
 
     ''' <summary>
@@ -58,13 +57,8 @@ Partial Public Class AdomdPivotTable
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
         If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
-        Dim MyMembers As List(Of Cydalio.Connectors.Olap.Member) = Me.GetShownMembers(MyHierarchy, MyAxis)
-        If MyOperation = PivotTableOperations.IsolateMember Then
-            MyMembers.RemoveAll(Function(M) M.UniqueName <> MyMember.UniqueName)
-        Else
-            MyMembers.RemoveAll(Function(M) M.UniqueName = MyMember.UniqueName)
-        End If
-        Me.SetAxisMembers(MyHierarchy, MyAxis, MyMembers)
+        Dim IsIsolated As Boolean = MyOperation = PivotTableOperations.IsolateMember
+        Me.SetAxisMembers(MyHierarchy, MyAxis, Me.GetShownMembers(MyHierarchy, MyAxis).Where(Function(M) (M.UniqueName = MyMember.UniqueName) = IsIsolated).Select(Function(M) M.UniqueName))
     End Sub
 
     ''' <summary>
@@ -98,60 +92,120 @@ Partial Public Class AdomdPivotTable
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
         If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
-        Dim MyMembers As New List(Of Cydalio.Connectors.Olap.Member)
-        For Each MyShown As Cydalio.Connectors.Olap.Member In Me.GetShownMembers(MyHierarchy, MyAxis)
+        Dim MyMembers As New List(Of String)
+        For Each MyShown As Microsoft.AnalysisServices.AdomdClient.Member In Me.GetShownMembers(MyHierarchy, MyAxis)
             Dim IsDrilled As Boolean = If(MyWholeSet, MyShown.LevelName = MyMember.LevelName, MyShown.UniqueName = MyMember.UniqueName)
             If Not IsDrilled AndAlso MyFunction IsNot Nothing Then Continue For
-            If MyKeepMember OrElse Not IsDrilled Then MyMembers.Add(MyShown)
-            If IsDrilled Then MyMembers.AddRange(Me.GetDescendants(MyShown, MyLevel).Where(Function(D) Not MyMembers.Exists(Function(M) M.UniqueName = D.UniqueName)))
+            If MyKeepMember OrElse Not IsDrilled Then MyMembers.Add(MyShown.UniqueName)
+            If IsDrilled Then MyMembers.AddRange(Me.GetDescendants(CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyShown.UniqueName), MyLevel))
         Next
         Me.SetAxisMembers(MyHierarchy, MyAxis, MyMembers, MyFunction)
     End Sub
 
-    ''' <summary>A member's descendants at a level (its children when no deeper level is given), in the cube's order.</summary>
-    Private Function GetDescendants(ByVal MyMember As Cydalio.Connectors.Olap.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level) As List(Of Cydalio.Connectors.Olap.Member)
-        Dim MyResult As New List(Of Cydalio.Connectors.Olap.Member)
+    ''' <summary>The unique names of a member's descendants at a level (its children when no deeper level is given), in the cube's order.</summary>
+    Private Function GetDescendants(ByVal MyMember As Cydalio.Connectors.Olap.Member, ByVal MyLevel As Cydalio.Connectors.Olap.Level) As List(Of String)
+        Dim MyResult As New List(Of String)
+        If MyMember Is Nothing Then Return MyResult
         For Each MyChild As Cydalio.Connectors.Olap.Member In CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Members(MyMember)
-            If MyLevel Is Nothing OrElse MyChild.LevelDepth >= MyLevel.Depth Then MyResult.Add(MyChild) Else MyResult.AddRange(Me.GetDescendants(MyChild, MyLevel))
+            If MyLevel Is Nothing OrElse MyChild.LevelDepth >= MyLevel.Depth Then MyResult.Add(MyChild.UniqueName) Else MyResult.AddRange(Me.GetDescendants(MyChild, MyLevel))
         Next
         Return MyResult
     End Function
 
     ''' <summary>
     ''' The members of a hierarchy the shown result holds on an axis of the table's query (columns:
-    ''' the cell set's first axis, rows: its second), each once, in their order, as the cube's members.
+    ''' the cell set's first axis, rows: its second), each once, in their order.
     ''' </summary>
-    Private Function GetShownMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex) As List(Of Cydalio.Connectors.Olap.Member)
-        Dim MyMembers As New List(Of Cydalio.Connectors.Olap.Member)
+    Private Function GetShownMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex) As List(Of Microsoft.AnalysisServices.AdomdClient.Member)
+        Dim MyMembers As New List(Of Microsoft.AnalysisServices.AdomdClient.Member)
         Dim MyIndex As Integer = If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, 0, 1)
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count <= MyIndex Then Return MyMembers
         For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.Axes(MyIndex).Positions
             For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
-                If MyMembers.Exists(Function(M) M.UniqueName = MyMember.UniqueName) OrElse AdomdHelper.GetParentHeirarchyUniqueName(MyCube, MyMember) <> MyHierarchy.UniqueName Then Continue For
-                Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
-                If MyCubeMember IsNot Nothing Then MyMembers.Add(MyCubeMember)
+                If Not MyMembers.Exists(Function(M) M.UniqueName = MyMember.UniqueName) AndAlso AdomdHelper.GetParentHeirarchyUniqueName(Me.Cube, MyMember) = MyHierarchy.UniqueName Then MyMembers.Add(MyMember)
             Next
         Next
         Return MyMembers
     End Function
 
     ''' <summary>
-    ''' The given members take their hierarchy's place on an axis of the table's query (a function
-    ''' given is applied to them), the axis is prepared again and the table runs; no member, no change.
+    ''' The cube's members of the given unique names (each once) take their hierarchy's place on an
+    ''' axis of the table's query (a function given is applied to them); no member, no change.
     ''' </summary>
-    Private Sub SetAxisMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyMembers As List(Of Cydalio.Connectors.Olap.Member), Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
-        If MyMembers.Count = 0 Then Exit Sub
-        Dim MyParser As Cydalio.OlapParser.Parser = If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser)
+    Private Sub SetAxisMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyUniqueNames As IEnumerable(Of String), Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
         Dim MyObjects As New Cydalio.OlapParser.ParserObjects
-        For Each MyMember As Cydalio.Connectors.Olap.Member In MyMembers
-            MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
+        For Each MyUniqueName As String In MyUniqueNames.Distinct()
+            Dim MyMember As Cydalio.Connectors.Olap.Member = CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyUniqueName)
+            If MyMember IsNot Nothing Then MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
         Next
+        Me.SetAxisObjects(MyHierarchy, MyAxis, MyObjects, MyFunction)
+    End Sub
+
+    ''' <summary>
+    ''' The given objects take their hierarchy's place on an axis of the table's query (a function
+    ''' given is applied to them), the axis is prepared again and the table runs; no object, no change.
+    ''' </summary>
+    Private Sub SetAxisObjects(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyObjects As Cydalio.OlapParser.ParserObjects, Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
+        If MyObjects Is Nothing OrElse MyObjects.Count = 0 Then Exit Sub
+        Dim MyParser As Cydalio.OlapParser.Parser = If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser)
         MyParser.ReplaceHierarchy(MyHierarchy, MyObjects)
         If MyFunction IsNot Nothing Then MyParser.ParserHierarchies(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction)
         MyParser.PrepareMdx(MyAxis, False)
         Dim MyMdxCommand As String = CStr(mvarParserBuilder)
         If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+#End Region
+
+#Region " Keys "
+
+    ''' <summary>
+    ''' The filter dialog of a hierarchy the table's query shows on its rows or columns (Ctrl+F):
+    ''' its filter members dialog, and the members picked there take its place on that axis; the
+    ''' table runs again. Nothing for a hierarchy on no axis, or when the dialog is cancelled.
+    ''' </summary>
+    Private Sub FilterDialog(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy)
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyHierarchy)
+        If MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Using MyDialog As New Cydalio.Win.OLAP.Source.DialogSelectFilterMembers(MyHierarchy, Me.ColorSchema, True)
+            MyDialog.MultiSelect = True
+            MyDialog.Initialise(Nothing)
+            MyDialog.ShowDialog()
+            If MyDialog.DialogOk Then Me.SetAxisObjects(MyHierarchy, MyAxis, MyDialog.ParserObjects)
+        End Using
+    End Sub
+
+    ''' <summary>Whether the rows leave out their empty members (the table shows no empty values in its rows).</summary>
+    Private ReadOnly Property NullSuppression() As Boolean
+        Get
+            Return Not Me.ShowEmptyValuesInRows
+        End Get
+    End Property
+
+    ''' <summary>The rows show their empty members, or leave them out again (Ctrl+Y).</summary>
+    Private Sub ToggleNullAlways()
+        Me.ShowEmptyValuesInRows = Not Me.ShowEmptyValuesInRows
+    End Sub
+
+    ''' <summary>Whether the selected cell holds a member of the rows or columns that has a parent to go up to.</summary>
+    Private ReadOnly Property CanDrill() As Boolean
+        Get
+            Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(Me.GetUserData(Me.Row, Me.Col), Microsoft.AnalysisServices.AdomdClient.Member)
+            Return MyMember IsNot Nothing AndAlso MyMember.Parent IsNot Nothing AndAlso Me.GetTableAxisIndex(MyMember) <> Cydalio.Olap.Data.PivotAxisIndex.None
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The selected member's hierarchy goes one level up on its axis (Ctrl+Z): each shown member
+    ''' of the selected member's level gives way to its parent (once); the table runs again.
+    ''' </summary>
+    Private Sub DrillUp()
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(Me.GetUserData(Me.Row, Me.Col), Microsoft.AnalysisServices.AdomdClient.Member)
+        If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
+        If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Me.SetAxisMembers(MyHierarchy, MyAxis, Me.GetShownMembers(MyHierarchy, MyAxis).Select(Function(M) If(M.LevelName = MyMember.LevelName AndAlso M.Parent IsNot Nothing, M.Parent.UniqueName, M.UniqueName)))
     End Sub
 
 #End Region

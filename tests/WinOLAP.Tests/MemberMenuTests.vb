@@ -6,8 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The pivot grid's right-click menu of a row's members over the sample cube (years on the rows):
-''' a right-click on a row header opens it, and its isolate, filter-out and drill items change the
-''' table's query, which runs again.
+''' a right-click on a row header opens it, and its isolate, filter-out and drill items (and Ctrl+Z,
+''' drill up) change the table's query, which runs again.
 ''' </summary>
 Public Class MemberMenuTests
 
@@ -54,6 +54,13 @@ Public Class MemberMenuTests
             Dim MyMenu As ContextMenuStrip = RightClick(MyTable, 1, 0)
             Click(MyTable, Item(MyMenu.Items, "Drill Through"))
             Assert.Equal({"2023", "Q1 2023", "Q2 2023", "Q3 2023", "Q4 2023", "2024"}, RowCaptions(MyTable))
+
+            ' Ctrl+Z on a quarter goes back up to the years, then drill through again.
+            MyTable.Select(2, 0)
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTable, {New KeyEventArgs(Keys.Control Or Keys.Z)})
+            SamplePivotTable.WaitForQuery(MyTable)
+            Assert.Equal({"2023", "2024"}, RowCaptions(MyTable))
+            Click(MyTable, Item(RightClick(MyTable, 1, 0).Items, "Drill Through"))
 
             ' Filter out a quarter, then drill 2024 to its months in its place.
             Click(MyTable, Item(Item(RightClick(MyTable, 3, 0).Items, "Filter Out").DropDownItems, "Q2 2023"))
