@@ -45,13 +45,13 @@ Partial Public Class AdomdPivotTable
 
         ' CType lets Nothing through to the check below, but any cell that is not an
         ' AdomdPivotCell raises InvalidCastException here.
-        Cell = CType(Me.GetCell(MyMouseRow, MyMouseCol), AdomdPivotCell)
+        Cell = AdomdPivotCell.CreateInstance(Me, MyMouseRow, MyMouseCol)
 
         If Cell Is Nothing Then
             Exit Sub
         End If
 
-        If Cell.Coordinates Is Nothing Then
+        If Cell.Cell Is Nothing Then
             Exit Sub
         End If
 
@@ -61,10 +61,10 @@ Partial Public Class AdomdPivotTable
 
         'Cell members
 
-        If Cell.Members.Count > 0 Then
+        If Cell.CellMembers.Count > 0 Then
 
-            IsolateMembersPopupMenuItem = New ToolStripMenuItem(IsolateMemberDisplayStr)
-            RemoveMembersPopupMenuItem = New ToolStripMenuItem(RemoveMemberDisplayStr)
+            IsolateMembersPopupMenuItem = New ToolStripMenuItem(My.Resources.OnlyInColumn)
+            RemoveMembersPopupMenuItem = New ToolStripMenuItem(My.Resources.FilterOut)
 
             ' Nothing means the group has not been created yet. Each drill-down group is
             ' created the first time a member with children is found. A group still Nothing
@@ -77,7 +77,7 @@ Partial Public Class AdomdPivotTable
             ParentNextLevelPopupMenuItem = Nothing
             ParentSetPopupMenuItem = Nothing
 
-            For Each CellMember In Cell.Members
+            For Each CellMember In Cell.CellMembers
 
                 TableAxisIndex = GetTableAxisIndex(CellMember)
 
@@ -101,17 +101,17 @@ Partial Public Class AdomdPivotTable
                 If CellMember.ChildCount > 0 Then
 
                     If CellPopupMenuItem Is Nothing Then
-                        CellPopupMenuItem = New ToolStripMenuItem(CellDisplayStr)
+                        CellPopupMenuItem = New ToolStripMenuItem(My.Resources.DrillThrough)
                         ' The Tag holds the whole member collection, so one click acts on
                         ' every member of the cell, not just this one.
-                        CellPopupMenuItem.Tag = Cell.Members
+                        CellPopupMenuItem.Tag = Cell.CellMembers
                         AddHandler CellPopupMenuItem.Click, AddressOf DDCellClicked
                     End If
 
                     'Members
 
                     If MembersPopupMenuItem Is Nothing Then
-                        MembersPopupMenuItem = New ToolStripMenuItem(DrillDownMemberDisplayStr)
+                        MembersPopupMenuItem = New ToolStripMenuItem(My.Resources.DrillToLevel)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -122,7 +122,7 @@ Partial Public Class AdomdPivotTable
                     'Next level
 
                     If NextLevelPopupMenuItem Is Nothing Then
-                        NextLevelPopupMenuItem = New ToolStripMenuItem(DrillDownLevelDisplayStr)
+                        NextLevelPopupMenuItem = New ToolStripMenuItem(My.Resources.DrillToNextLevel)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -133,7 +133,7 @@ Partial Public Class AdomdPivotTable
                     'Set
 
                     If SetMembersPopupMenuItem Is Nothing Then
-                        SetMembersPopupMenuItem = New ToolStripMenuItem(DrillDownSetDisplayStr)
+                        SetMembersPopupMenuItem = New ToolStripMenuItem(My.Resources.GoToChild)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -144,7 +144,7 @@ Partial Public Class AdomdPivotTable
                     'Members with parent
 
                     If ParentPopupMenuItem Is Nothing Then
-                        ParentPopupMenuItem = New ToolStripMenuItem(ParentDisplayStr)
+                        ParentPopupMenuItem = New ToolStripMenuItem(My.Resources.DrillToLevelWithParent)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -155,7 +155,7 @@ Partial Public Class AdomdPivotTable
                     'Next level with parent
 
                     If ParentNextLevelPopupMenuItem Is Nothing Then
-                        ParentNextLevelPopupMenuItem = New ToolStripMenuItem(LevelWithParentDisplayStr)
+                        ParentNextLevelPopupMenuItem = New ToolStripMenuItem(My.Resources.DrillToNextLevelWithParent)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -166,7 +166,7 @@ Partial Public Class AdomdPivotTable
                     'Set with parent
 
                     If ParentSetPopupMenuItem Is Nothing Then
-                        ParentSetPopupMenuItem = New ToolStripMenuItem(ParentDisplayStr)
+                        ParentSetPopupMenuItem = New ToolStripMenuItem(My.Resources.GoToChildWithParent)
                     End If
 
                     PopupMenuItem = New ToolStripMenuItem(CellMember.Caption)
@@ -207,7 +207,7 @@ Partial Public Class AdomdPivotTable
                 ' example, two drillable members give 2 entries, then a separator and
                 ' "More...", for 4 items.
                 If MembersPopupMenuItem.DropDownItems.Count > 1 Then
-                    MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                    MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                     MemberPopupMenuItem.Tag = Cell
                     AddHandler MemberPopupMenuItem.Click, AddressOf DDMemberMoreClicked
                     Call MembersPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -219,7 +219,7 @@ Partial Public Class AdomdPivotTable
                     Call MyPopupMenu.Items.Add(NextLevelPopupMenuItem)
 
                     If NextLevelPopupMenuItem.DropDownItems.Count > 1 Then
-                        MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                        MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                         MemberPopupMenuItem.Tag = Cell
                         AddHandler MemberPopupMenuItem.Click, AddressOf DDLevelMoreClicked
                         Call NextLevelPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -233,7 +233,7 @@ Partial Public Class AdomdPivotTable
                     Call MyPopupMenu.Items.Add(SetMembersPopupMenuItem)
 
                     If SetMembersPopupMenuItem.DropDownItems.Count > 1 Then
-                        MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                        MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                         MemberPopupMenuItem.Tag = Cell
                         AddHandler MemberPopupMenuItem.Click, AddressOf DDSetMoreClicked
                         Call SetMembersPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -252,7 +252,7 @@ Partial Public Class AdomdPivotTable
                 Call MyPopupMenu.Items.Add(ParentPopupMenuItem)
 
                 If ParentPopupMenuItem.DropDownItems.Count > 1 Then
-                    MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                    MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                     MemberPopupMenuItem.Tag = Cell
                     AddHandler MemberPopupMenuItem.Click, AddressOf DDMemberMoreWithParentClicked
                     Call ParentPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -264,7 +264,7 @@ Partial Public Class AdomdPivotTable
                     Call MyPopupMenu.Items.Add(ParentNextLevelPopupMenuItem)
 
                     If ParentNextLevelPopupMenuItem.DropDownItems.Count > 1 Then
-                        MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                        MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                         MemberPopupMenuItem.Tag = Cell
                         AddHandler MemberPopupMenuItem.Click, AddressOf DDLevelMoreWithParentClicked
                         Call ParentNextLevelPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -278,7 +278,7 @@ Partial Public Class AdomdPivotTable
                     Call MyPopupMenu.Items.Add(ParentSetPopupMenuItem)
 
                     If ParentSetPopupMenuItem.DropDownItems.Count > 1 Then
-                        MemberPopupMenuItem = New ToolStripMenuItem(MoreDisplayStr & "...")
+                        MemberPopupMenuItem = New ToolStripMenuItem(My.Resources.ManageInColumn & "...")
                         MemberPopupMenuItem.Tag = Cell
                         AddHandler MemberPopupMenuItem.Click, AddressOf DDSetMoreWithParentClicked
                         Call ParentSetPopupMenuItem.DropDownItems.Add(New ToolStripSeparator)
@@ -293,11 +293,11 @@ Partial Public Class AdomdPivotTable
 
         'Exceptions and Drill Through's
 
-        If Cell.Coordinates IsNot Nothing Then
-            If Cell.Coordinates.RowTuple IsNot Nothing Then
-                If Cell.Coordinates.ColumnTuple IsNot Nothing Then
+        If Cell.Cell IsNot Nothing Then
+            If Cell.RowMembers IsNot Nothing Then
+                If Cell.ColMembers IsNot Nothing Then
                     If Cell.PivotMeasure IsNot Nothing Then
-                        If Cell.PivotMeasure.IsEnabled Then
+                        If Cell.PivotMeasure.Measure IsNot Nothing Then
 
                             ' This separator is added only after existing items, so a menu
                             ' never starts with a separator.
@@ -305,13 +305,13 @@ Partial Public Class AdomdPivotTable
                                 Call PopupMenu.Items.Add(New ToolStripSeparator)
                             End If
 
-                            ExceptionsPopupMenuItem = New ToolStripMenuItem(MyExceptionsDisplayStr)
+                            ExceptionsPopupMenuItem = New ToolStripMenuItem("Exceptions")
                             Call PrepareExceptionsMenus(ExceptionsPopupMenuItem, Cell)
                             Call PopupMenu.Items.Add(ExceptionsPopupMenuItem)
 
                             ' Actions are looked up by the measure's unique name, at cell
                             ' scope, for every invocation type.
-                            DrillThroughActions = CType(Me.Cube.GetActions(Cell.PivotMeasure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cell, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All), Cydalio.Connectors.Olap.Actions)
+                            DrillThroughActions = CType(Me.Cube.GetActions(Cell.PivotMeasure.Measure.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.Cells, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All), Cydalio.Connectors.Olap.Actions)
 
                             If DrillThroughActions IsNot Nothing Then
                                 If DrillThroughActions.Count > 0 Then
@@ -333,21 +333,21 @@ Partial Public Class AdomdPivotTable
                                         ' coordinates before they are run. Members on the
                                         ' measures level go into the action's measure list and
                                         ' all others into its member list.
-                                        If DrillThroughAction.ActionType = Cydalio.Connectors.Olap.ActionTypeEnum.DrillThrough AndAlso Cell.Members IsNot Nothing AndAlso Cell.Members.Count > 0 Then
+                                        If DrillThroughAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.DrillThrough AndAlso Cell.CellMembers IsNot Nothing AndAlso Cell.CellMembers.Count > 0 Then
 
-                                            For Each ActionMember In Cell.Members
+                                            For Each ActionMember In Cell.CellMembers
                                                 If ActionMember.LevelName = "[Measures].[MeasuresLevel]" Then
-                                                    Call DrillThroughAction.Measures.Add(ActionMember.UniqueName)
+                                                    Call DrillThroughAction.CellMeasures.Add(ActionMember.UniqueName)
                                                 Else
-                                                    Call DrillThroughAction.Members.Add(ActionMember.UniqueName)
+                                                    Call DrillThroughAction.CellMembers.Add(ActionMember.UniqueName)
                                                 End If
                                             Next
 
                                             ' If no cell member was a measure, the cell's own
                                             ' measure is used. Every drill-through action then
                                             ' gets at least one measure.
-                                            If DrillThroughAction.Measures.Count = 0 AndAlso Cell.PivotMeasure IsNot Nothing Then
-                                                Call DrillThroughAction.Measures.Add(Cell.PivotMeasure.UniqueName)
+                                            If DrillThroughAction.CellMeasures.Count = 0 AndAlso Cell.PivotMeasure IsNot Nothing Then
+                                                Call DrillThroughAction.CellMeasures.Add(Cell.PivotMeasure.Measure.UniqueName)
                                             End If
 
                                         End If
@@ -379,7 +379,7 @@ Partial Public Class AdomdPivotTable
                 ' prepared for Add.
                 If Me.HasCellNote(MyMouseRow, MyMouseCol) Then
 
-                    CellNote = CType(Me.PivotData.PivotCellNotes.GetCellNote(MyMouseRow, MyMouseCol), PivotCellNote)
+                    CellNote = CType(Me.PivotData.PivotCellNotes.Item(MyMouseRow, MyMouseCol), PivotCellNote)
 
                     If CellNote IsNot Nothing Then
 

@@ -4,16 +4,36 @@ Partial Public Class AdomdPivotTable
 #Region " Right-click menus "
 
     ''' <summary>
-    ''' A right-click on the grid: on a row header holding a member, the menu of that row's members
+    ''' A right-click on the grid: on a data cell, the cell's menu (OnShowPopupMenuForCell, which
+    ''' shows itself); on a row header holding a member, the menu of that row's members
     ''' (OnShowPopupMenuForMembers: isolate, remove, drill), shown at the mouse when it has items.
     ''' </summary>
     Protected Overrides Sub OnGridRightMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         If Me.IsBusy OrElse Me.MouseRow < 0 OrElse Me.MouseCol < 0 Then Exit Sub
         Dim MyRow As Integer = Me.MouseRow, MyCol As Integer = Me.MouseCol
         Me.PopupMenu.Items.Clear()
-        If TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Member AndAlso MyRow >= Me.Rows.Fixed AndAlso MyCol < Me.Cols.Fixed Then
+        If TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Cell Then
+            Me.OnShowPopupMenuForCell(MyRow, MyCol, e, Me.PopupMenu, True)
+        ElseIf TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Member AndAlso MyRow >= Me.Rows.Fixed AndAlso MyCol < Me.Cols.Fixed Then
             Me.OnShowPopupMenuForMembers(MyRow, Me.PopupMenu, True)
             If Me.PopupMenu.Items.Count > 0 Then Me.PopupMenu.Show(Me, e.Location)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' An action of the cell's menu: a URL action goes to the host (RunAction); a drill-through
+    ''' action opens the drill-through window, which runs its rows on the cube's connection.
+    ''' </summary>
+    Private Sub OnRunAction(ByVal MySender As Object, ByVal e As EventArgs)
+        Dim MyAction As Cydalio.Connectors.Olap.Action = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Cydalio.Connectors.Olap.Action)
+        If MyAction Is Nothing Then Exit Sub
+        If MyAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.Url Then
+            Me.OnPropertyChanged(Me, PivotTableEvents.RunAction, MyAction)
+        ElseIf MyAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.DrillThrough Then
+            Using MyForm As New Cydalio.Win.OLAP.Source.OlapDrillThrough(Me) With {.OlapAction = MyAction, .ColorSchema = Me.ColorSchema}
+                MyForm.InitialiseControls()
+                MyForm.ShowDialog(Me)
+            End Using
         End If
     End Sub
 
