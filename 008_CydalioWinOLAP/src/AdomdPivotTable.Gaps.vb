@@ -194,6 +194,7 @@ Partial Public Class AdomdPivotTable
         Finally
             Me.EndUpdate()
         End Try
+        Me.ShowCalculatedRowCols()
         Me.OnPropertyChanged(Me, PivotTableEvents.DisplayedCellset, Nothing)
     End Sub
 
@@ -501,7 +502,7 @@ Partial Public Class AdomdPivotTable
                 If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
                 Dim MyMdxCommand As String = Me.ReplaceFilter(MyHierarchy)
                 If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
-            Case PivotTableOperations.IsolateMember, PivotTableOperations.RemoveMember
+            Case PivotTableOperations.IsolateMember, PivotTableOperations.IsolateMemberMore, PivotTableOperations.RemoveMember
                 Me.DoMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RowAxisFunction_Edit, PivotTableOperations.RowAxisFunction_Remove, PivotTableOperations.ColumnAxisFunction_Edit, PivotTableOperations.ColumnAxisFunction_Remove
                 Me.DoAxisFunctionOperation(MyOperation, MyObject)

@@ -77,6 +77,15 @@ Partial Public Class AdomdPivotTable
         Me.CalculatedRowCols.RemoveAll(Function(C) C.PivotShowMode = MyMode)
     End Sub
 
+    ''' <summary>The grid functions shown before the table laid its result out again are shown on the new one.</summary>
+    Private Sub ShowCalculatedRowCols()
+        Dim MyModes As List(Of PivotShowMode) = Me.CalculatedRowCols.Select(Function(C) C.PivotShowMode).Distinct().ToList()
+        Me.CalculatedRowCols.Clear()
+        For Each MyMode As PivotShowMode In MyModes
+            Me.OnShowAs(MyMode)
+        Next
+    End Sub
+
     ''' <summary>
     ''' The function and side of a mode by its name (the sides' values differ from one function to
     ''' the next): False for Normal, the sparklines and the subtotals, which add no line here.

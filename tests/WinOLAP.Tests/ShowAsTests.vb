@@ -40,6 +40,12 @@ Public Class ShowAsTests
             Assert.True(MyTable.CalculatedRowCols.CheckingExistingItem(PivotShowMode.RankRight))
             Assert.Equal(1.0, CDbl(MyTable(MyFirst + MyGreatest, MyColumns + 1)))
             Assert.Equal(MySales(1) - MySales(0), CDbl(MyTable(MyFirst + 1, MyColumns + 3)), 6)
+
+            ' Run again, the table shows the same functions on its new result.
+            MyTable.ExecuteQuery()
+            SamplePivotTable.WaitForQuery(MyTable)
+            Assert.Equal(MyColumns + 4, MyTable.Cols.Count)
+            Assert.Equal(1.0, CDbl(MyTable(MyFirst + MyGreatest, MyColumns + 1)))
         End Using
     End Sub
 
