@@ -36,7 +36,7 @@ Partial Public Class AdomdPivotTable
         strColMembers = ""
 
         ' is drill down or snapshot?
-        Select Case RowUsageMode
+        Select Case QueryUsageMode
 
             Case QueryUsageMode.DrillDown
 
@@ -104,9 +104,9 @@ Partial Public Class AdomdPivotTable
                     ' When the cell is exactly an ADOMD Cell (a subclass fails GetType Is),
                     ' its own tooltip text is returned and the row, column and measure text
                     ' built so far is dropped.
-                    If Me.GetPivotCell(MyRowIndex, MyColIndex) IsNot Nothing AndAlso Me.GetPivotCell(MyRowIndex, MyColIndex).GetType Is GetType(Cell) Then
+                    If Me.GetUserData(MyRowIndex, MyColIndex) IsNot Nothing AndAlso Me.GetUserData(MyRowIndex, MyColIndex).GetType Is GetType(Cell) Then
 
-                        xcell = Me.GetPivotCell(MyRowIndex, MyColIndex)
+                        xcell = Me.GetUserData(MyRowIndex, MyColIndex)
 
                         str = GetToolStripString(xcell, MyRowIndex, MyColIndex)
 
@@ -180,9 +180,9 @@ Partial Public Class AdomdPivotTable
 
                     ' Same rule as drill-down mode: an exact StaticCell makes
                     ' GetToolStripString's text the whole tooltip.
-                    If Me.GetPivotCell(MyRowIndex, MyColIndex) IsNot Nothing AndAlso Me.GetPivotCell(MyRowIndex, MyColIndex).GetType Is GetType(StaticCell) Then
+                    If Me.GetData(MyRowIndex, MyColIndex) IsNot Nothing AndAlso Me.GetData(MyRowIndex, MyColIndex).GetType Is GetType(StaticCell) Then
 
-                        objStcCell = Me.GetPivotCell(MyRowIndex, MyColIndex)
+                        objStcCell = Me.GetData(MyRowIndex, MyColIndex)
 
                         str = GetToolStripString(objStcCell)
 

@@ -36,27 +36,27 @@ Partial Public Class AdomdPivotTable
         ' members, a caption mismatch, or any query mode other than DrillDown and Snapshot.
         ToolTip = ""
         If MyGraphLabel Is Nothing Then Return ToolTip
-        If MyGraphLabel.PivotRowIndex < 0 Then Return ToolTip
+        If MyGraphLabel.Index < 0 Then Return ToolTip
 
         Select Case Me.QueryUsageMode
             Case QueryUsageMode.DrillDown
                 ' Drill down members
-                Elements = Me.GetDrillDownElements_Row(MyGraphLabel.PivotRowIndex, False)
+                Elements = Me.GetDrillDownElements_Row(MyGraphLabel.Index, False)
                 If Elements Is Nothing Then Return ToolTip
                 If Elements.Count <= 0 Then Return ToolTip
 
                 MemberCaption = Elements.GetCaption(False)
                 ' The match is ordinal and case-sensitive. Any other caption leaves the tooltip
                 ' empty instead of showing a partial one.
-                If Not String.IsNullOrEmpty(MemberCaption) AndAlso String.Equals(MemberCaption, MyGraphLabel.Caption) Then
+                If Not String.IsNullOrEmpty(MemberCaption) AndAlso String.Equals(MemberCaption, MyGraphLabel.Value) Then
                     ToolTip = ToolTip & "<table><tr><td><parm><img src='res://Member'></parm></td>" ' the member
                     ToolTip = ToolTip & "<td><parm></parm></td>"
                     ToolTip = ToolTip & "<td><b><parm>@Title</parm></b></td></tr></table>"
                     ' This runs before any rows are appended, so only the header's placeholder is
                     ' replaced.
-                    ToolTip = Replace(ToolTip, "@Title", MyGraphLabel.Caption)
+                    ToolTip = Replace(ToolTip, "@Title", MyGraphLabel.Value)
                     ' Columns before this index are never scanned.
-                    StartColumn = Me.GetColumnCountDefault
+                    StartColumn = Me.Cols.Fixed
                     ToolTip = ToolTip & "<parm><hr noshade size=1 style='margin:1' color=#808080></parm>"
                     ToolTip = ToolTip & "<table>"
 
@@ -69,8 +69,8 @@ Partial Public Class AdomdPivotTable
 
                         ' The runtime type must be exactly Cell. Empty cells and instances of
                         ' types derived from Cell are skipped.
-                        If Me.GetData(MyGraphLabel.PivotRowIndex, ColumnIndex) IsNot Nothing AndAlso Me.GetData(MyGraphLabel.PivotRowIndex, ColumnIndex).GetType() Is GetType(Cell) Then
-                            MyCell = CType(Me.GetData(MyGraphLabel.PivotRowIndex, ColumnIndex), Cell)
+                        If Me.GetUserData(MyGraphLabel.Index, ColumnIndex) IsNot Nothing AndAlso Me.GetUserData(MyGraphLabel.Index, ColumnIndex).GetType() Is GetType(Cell) Then
+                            MyCell = CType(Me.GetUserData(MyGraphLabel.Index, ColumnIndex), Cell)
                             If MyCell IsNot Nothing Then
                                 ' Elements is reused here because the row members are no longer
                                 ' needed once the caption check has passed.
@@ -100,18 +100,18 @@ Partial Public Class AdomdPivotTable
 
             Case QueryUsageMode.Snapshot
                 ' Snapshot members
-                MyStaticMembers = Me.GetSnapshotElements_Row(MyGraphLabel.PivotRowIndex, False)
+                MyStaticMembers = Me.GetSnapshotElements_Row(MyGraphLabel.Index, False)
                 If MyStaticMembers Is Nothing Then Return ToolTip
                 If MyStaticMembers.Count <= 0 Then Return ToolTip
 
                 StaticCaption = MyStaticMembers.GetCaption(False)
-                If Not String.IsNullOrEmpty(StaticCaption) AndAlso String.Equals(StaticCaption, MyGraphLabel.Caption) Then
+                If Not String.IsNullOrEmpty(StaticCaption) AndAlso String.Equals(StaticCaption, MyGraphLabel.Value) Then
                     ToolTip = ToolTip & "<table><tr><td><parm><img src='res://Member'></parm></td>" ' the member
                     ToolTip = ToolTip & "<td><parm></parm></td>"
                     ToolTip = ToolTip & "<td><b><parm>@Title</parm></b></td></tr></table>"
-                    ToolTip = Replace(ToolTip, "@Title", MyGraphLabel.Caption)
-                    RowCountDefault = Me.GetRowCountDefault
-                    StaticStartColumn = Me.GetColumnCountDefault
+                    ToolTip = Replace(ToolTip, "@Title", MyGraphLabel.Value)
+                    RowCountDefault = Me.Rows.Fixed
+                    StaticStartColumn = Me.Cols.Fixed
                     ToolTip = ToolTip & "<parm><hr noshade size=1 style='margin:1' color=#808080></parm>"
                     ToolTip = ToolTip & "<table>"
 
@@ -123,8 +123,8 @@ Partial Public Class AdomdPivotTable
                         If RowCount > 20 Then Exit For
 
                         ' Only cells whose runtime type is exactly StaticCell are used here.
-                        If Me.GetData(MyGraphLabel.PivotRowIndex, StaticColumnIndex) IsNot Nothing AndAlso Me.GetData(MyGraphLabel.PivotRowIndex, StaticColumnIndex).GetType() Is GetType(StaticCell) Then
-                            MyStaticCell = CType(Me.GetData(MyGraphLabel.PivotRowIndex, StaticColumnIndex), StaticCell)
+                        If Me.GetData(MyGraphLabel.Index, StaticColumnIndex) IsNot Nothing AndAlso Me.GetData(MyGraphLabel.Index, StaticColumnIndex).GetType() Is GetType(StaticCell) Then
+                            MyStaticCell = CType(Me.GetData(MyGraphLabel.Index, StaticColumnIndex), StaticCell)
                             If MyStaticCell IsNot Nothing Then
                                 MyStaticMembers = Me.GetSnapshotElements_Column(StaticColumnIndex, False)
                                 If MyStaticMembers IsNot Nothing AndAlso MyStaticMembers.Count > 0 Then

@@ -7,7 +7,7 @@ Imports Xunit
 ''' </summary>
 Public Class CurrentMemberGraphTests
 
-    Private Class HostForm
+    Friend Class HostForm
         Inherits Form
         Implements Cydalio.Common.ISuperToolTip
 
