@@ -68,10 +68,14 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' A member of the result (the popup menus' isolate and remove items) on the axis showing its
-    ''' hierarchy: isolate keeps it alone there, remove keeps the hierarchy's other shown members.
-    ''' The table runs again.
+    ''' hierarchy: isolate keeps it alone there, remove keeps the hierarchy's other shown members;
+    ''' the table runs again. Isolate more opens the isolate-more dialog.
     ''' </summary>
     Private Sub DoMemberOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
+        If MyOperation = PivotTableOperations.IsolateMemberMore Then
+            Me.IsolateMembersMore()
+            Exit Sub
+        End If
         Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(MyObject, Microsoft.AnalysisServices.AdomdClient.Member)
         If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
@@ -79,6 +83,47 @@ Partial Public Class AdomdPivotTable
         If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
         Dim IsIsolated As Boolean = MyOperation = PivotTableOperations.IsolateMember
         Me.SetAxisMembers(MyHierarchy, MyAxis, Me.GetShownMembers(MyHierarchy, MyAxis).Where(Function(M) (M.UniqueName = MyMember.UniqueName) = IsIsolated).Select(Function(M) M.UniqueName))
+    End Sub
+
+    ''' <summary>
+    ''' The isolate-more dialog (the menus' "Manage in Column..." and "More..." items): each
+    ''' hierarchy of the table's rows and columns with its shown members, and each filter
+    ''' hierarchy with its filter members, all checked; the members left checked take their
+    ''' hierarchies' places and the table runs again.
+    ''' </summary>
+    Private Sub IsolateMembersMore()
+        If mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Using MyDialog As New Cydalio.Win.OLAP.Source.DialogIsolateMembersMore(Me.ColorSchema, Me.ImageList16)
+            For Each MyParser As Cydalio.OlapParser.Parser In {mvarParserBuilder.RowParser, mvarParserBuilder.ColumnParser, mvarParserBuilder.FilterParser}
+                For Each MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy In MyParser.ParserHierarchies
+                    Dim MyMembers As New Cydalio.Connectors.Olap.Members
+                    If MyParser Is mvarParserBuilder.FilterParser Then
+                        For Each MyParserObject As Cydalio.OlapParser.ParserObject In MyParser.ParserObjects
+                            If TypeOf MyParserObject.ServerObject Is Cydalio.Connectors.Olap.Member AndAlso MyParserObject.ParserHierarchy IsNot Nothing AndAlso MyParserObject.ParserHierarchy.UniqueName = MyParserHierarchy.UniqueName Then MyMembers.Add(CType(MyParserObject.ServerObject, Cydalio.Connectors.Olap.Member))
+                        Next
+                    Else
+                        For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In Me.GetShownMembers(MyParserHierarchy.Hierarchy, If(MyParser Is mvarParserBuilder.RowParser, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn))
+                            Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
+                            If MyCubeMember IsNot Nothing Then MyMembers.Add(MyCubeMember)
+                        Next
+                    End If
+                    If MyMembers.Count = 0 Then Continue For
+                    If MyParser Is mvarParserBuilder.RowParser Then
+                        MyDialog.InitialiseRowMembers(MyParserHierarchy.Hierarchy, MyMembers, MyParser.CalculatedMembers(MyParserHierarchy))
+                    ElseIf MyParser Is mvarParserBuilder.ColumnParser Then
+                        MyDialog.InitialiseColumnMembers(MyParserHierarchy.Hierarchy, MyMembers, MyParser.CalculatedMembers(MyParserHierarchy))
+                    Else
+                        MyDialog.InitialiseFilterMembers(MyParserHierarchy.Hierarchy, MyMembers, MyParser.CalculatedMembers(MyParserHierarchy))
+                    End If
+                Next
+            Next
+            MyDialog.ShowDialog(Me)
+            If MyDialog.DialogOk AndAlso MyDialog.UpdateParserBuilder(mvarParserBuilder) Then
+                Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+                If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+            End If
+        End Using
     End Sub
 
     ''' <summary>

@@ -78,4 +78,42 @@ Public Class MemberMenuTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheIsolateMoreDialogKeepsTheMembersLeftChecked()
+        Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyBuilder As New ParserBuilder(MyCube)
+            MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
+            MyBuilder.RowParser.AddParserObject(New ParserObject(MyCube.Dimensions("[Date]").Hierarchies(0).Levels(1)))
+            MyBuilder.ColumnParser.PrepareMdx(PivotAxisIndex.Columns)
+            MyBuilder.RowParser.PrepareMdx(PivotAxisIndex.Rows)
+            MyTable.ExecuteQuery(MyBuilder)
+            SamplePivotTable.WaitForQuery(MyTable)
+            MyForm.Show()
+            Click(MyTable, Item(RightClick(MyTable, 1, 0).Items, "Drill Through"))
+
+            ' The dialog lists the rows' members, all checked: 2024 and Q2 2023 are unchecked, then OK.
+            Dim MyCaptions As New List(Of String)
+            Dim MyTimer As New Timer() With {.Interval = 50}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyDialog As Cydalio.Win.OLAP.Source.DialogIsolateMembersMore = Application.OpenForms.OfType(Of Cydalio.Win.OLAP.Source.DialogIsolateMembersMore).FirstOrDefault()
+                                         If MyDialog Is Nothing Then Exit Sub
+                                         MyTimer.Stop()
+                                         Dim MyTree As TreeView = CType(MyDialog.GetType().GetProperty("tvRowMembers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyDialog), TreeView)
+                                         For Each MyNode As TreeNode In MyTree.Nodes(0).Nodes
+                                             MyCaptions.Add(MyNode.Text & If(MyNode.Checked, "+", "-"))
+                                             If MyNode.Text = "2024" OrElse MyNode.Text = "Q2 2023" Then MyNode.Checked = False
+                                         Next
+                                         CType(MyDialog.GetType().GetProperty("ButtonOK", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyDialog), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+                                     End Sub
+            MyTimer.Start()
+            Dim MyMore As ToolStripMenuItem = Item(Item(RightClick(MyTable, 1, 0).Items, "Only in Column").DropDownItems, "Manage in Column...")
+            Click(MyTable, MyMore)
+            MyTimer.Dispose()
+            Assert.Equal({"2023+", "Q1 2023+", "Q2 2023+", "Q3 2023+", "Q4 2023+", "2024+"}, MyCaptions)
+            Assert.Equal({"2023", "Q1 2023", "Q3 2023", "Q4 2023"}, RowCaptions(MyTable))
+        End Using
+    End Sub
+
 End Class

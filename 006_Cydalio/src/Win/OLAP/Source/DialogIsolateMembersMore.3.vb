@@ -17,7 +17,7 @@ Namespace Win.OLAP.Source
       ' Stays True only while the tree is being filled. The Catch below swallows every error, so
       ' the reset after EndUpdate always runs.
       mvarFirstPass = True
-      RadTreeViewSource.BeginUpdate()
+      tvRowMembers.BeginUpdate()
 
       Try
 
@@ -28,7 +28,7 @@ Namespace Win.OLAP.Source
 
         ' Expandable hierarchies get one pair of member icons and other hierarchies get another.
         ' Otherwise the branches match.
-        If MyHierarchy.CanExpand Then
+        If MyHierarchy.Levels.Count > 1 Then
 
           ' Calculated members are looked up only when the collection exists and is non-empty. If
           ' not, every node keeps the plain member icon and Tag.
@@ -97,11 +97,11 @@ Namespace Win.OLAP.Source
         End If
 
         ' Added last, so a failure while building children leaves the tree without this hierarchy.
-        RadTreeViewSource.Nodes.Add(mySelectedNode)
+        tvRowMembers.Nodes.Add(mySelectedNode)
       Catch ex As Exception
       End Try
 
-      RadTreeViewSource.EndUpdate()
+      tvRowMembers.EndUpdate()
 
       mvarFirstPass = False
 

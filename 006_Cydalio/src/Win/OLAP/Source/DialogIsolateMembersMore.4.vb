@@ -14,7 +14,7 @@ Partial Public Class DialogIsolateMembersMore
 
         ' Paired with EndUpdate below, which still runs when loading fails because every exception
         ' is caught.
-        TVColumnFields.BeginUpdate()
+        tvColumnMembers.BeginUpdate()
 
         Try
 
@@ -30,7 +30,7 @@ Partial Public Class DialogIsolateMembersMore
             mvarTreeNode.Tag = MyHierarchy
 
             ' Date hierarchies use image 77, or 78 with a calculated member; others use 82, or 84.
-            If MyHierarchy.IsDate() Then
+            If MyHierarchy.IsTimeHierarchy Then
 
                 If MyCalculatedMembers IsNot Nothing AndAlso MyCalculatedMembers.Count > 0 Then
 
@@ -150,13 +150,13 @@ Partial Public Class DialogIsolateMembersMore
             End If
 
             'Now we can add the root node to the tree
-            TVColumnFields.Nodes.Add(mvarTreeNode)
+            tvColumnMembers.Nodes.Add(mvarTreeNode)
 
         Catch ex As Exception
 
         End Try
 
-        TVColumnFields.EndUpdate()
+        tvColumnMembers.EndUpdate()
 
         ' Reset only after EndUpdate, so the tree is drawn again before the flag clears.
         mvarFirstPass = False

@@ -10,7 +10,7 @@ Partial Public Class DialogIsolateMembersMore
 
     Public Sub InitialiseFilterMembers(ByVal MyHierarchy As Hierarchy, ByVal MyMembers As Members, ByVal MyCalculatedMembers As CalculatedMembers)
         mvarFirstPass = True
-        Me.cmbFilter.BeginUpdate()
+        Me.tvFilterMembers.BeginUpdate()
         Try
             Dim tnUnit, tnMember As TreeNode
             Dim MyMember As Member
@@ -22,13 +22,13 @@ Partial Public Class DialogIsolateMembersMore
             tnUnit.Tag = MyHierarchy
             ' Hierarchies with an All level get image 77, or 78 for calculated matches. The others
             ' get 82, or 84 for calculated matches.
-            If MyHierarchy.HasAll Then
+            If Not String.IsNullOrEmpty(MyHierarchy.AllMember) Then
                 ' When there are no calculated members or the collection is empty, the per-member
                 ' lookup is skipped entirely.
                 If MyCalculatedMembers IsNot Nothing AndAlso MyCalculatedMembers.Count > 0 Then
                     For Each MyMember In MyMembers
                         tnMember = tnUnit.Nodes.Add(MyMember.Caption)
-                        If MyMember.ParentMember IsNot Nothing Then
+                        If MyMember.Caption IsNot Nothing Then
                             tnMember.ToolTipText = MyMember.Caption
                         End If
                         tnMember.Tag = MyMember
@@ -46,7 +46,7 @@ Partial Public Class DialogIsolateMembersMore
                 Else
                     For Each MyMember In MyMembers
                         tnMember = tnUnit.Nodes.Add(MyMember.Caption)
-                        If MyMember.ParentMember IsNot Nothing Then
+                        If MyMember.Caption IsNot Nothing Then
                             tnMember.ToolTipText = MyMember.Caption
                         End If
                         tnMember.Tag = MyMember
@@ -58,7 +58,7 @@ Partial Public Class DialogIsolateMembersMore
                 If MyCalculatedMembers IsNot Nothing AndAlso MyCalculatedMembers.Count > 0 Then
                     For Each MyMember In MyMembers
                         tnMember = tnUnit.Nodes.Add(MyMember.Caption)
-                        If MyMember.ParentMember IsNot Nothing Then
+                        If MyMember.Caption IsNot Nothing Then
                             tnMember.ToolTipText = MyMember.Caption
                         End If
                         tnMember.Tag = MyMember
@@ -72,7 +72,7 @@ Partial Public Class DialogIsolateMembersMore
                 Else
                     For Each MyMember In MyMembers
                         tnMember = tnUnit.Nodes.Add(MyMember.Caption)
-                        If MyMember.ParentMember IsNot Nothing Then
+                        If MyMember.Caption IsNot Nothing Then
                             tnMember.ToolTipText = MyMember.Caption
                         End If
                         tnMember.Tag = MyMember
@@ -86,12 +86,12 @@ Partial Public Class DialogIsolateMembersMore
                 tnUnit.Checked = True
                 tnUnit.Expand()
             End If
-            Me.cmbFilter.Nodes.Add(tnUnit)
+            Me.tvFilterMembers.Nodes.Add(tnUnit)
         Catch ex As Exception
         End Try
         ' This runs even when building the tree throws, because the Catch above takes every
         ' exception, so the drop-down always leaves update mode.
-        Me.cmbFilter.EndUpdate()
+        Me.tvFilterMembers.EndUpdate()
         ' The flag is True only while nodes are being added and checked. It is cleared before
         ' RefreshSelectedMembers, so the refresh sees a finished tree.
         mvarFirstPass = False
