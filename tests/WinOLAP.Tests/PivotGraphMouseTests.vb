@@ -4,7 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' A line graph of a pivot table's measures over the sample cube, on a form that shows tooltips:
 ''' the point under the mouse shows the table's tooltip of the cell it draws (its measure, value and
-''' members), and a right click on it opens the table's menu of that cell.
+''' members), and a right click on it opens the table's menu of that cell; the same tooltip shows
+''' over a bar of the 3D graph of a measure.
 ''' </summary>
 Public Class PivotGraphMouseTests
 
@@ -64,6 +65,33 @@ Public Class PivotGraphMouseTests
 
             Assert.Contains("Drill Through", MyMenu.Items.Cast(Of ToolStripItem)().Select(Function(I) I.Text))
             MyMenu.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheBarUnderTheMouseOfA3DGraphShowsItsCell()
+        Using MyForm As New CurrentMemberGraphTests.HostForm() With {.Width = 600, .Height = 400}, MySample As New SamplePivotTable("SELECT {[Measures].[Quantity], [Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
+            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph3D = MySample.Table.GetPivotGraph3D(New Cydalio.Common.Graph.PivotGraph3DSetting(), New PivotMeasure() With {.Name = "Sales Amount"})
+            MySample.Table.Dock = DockStyle.Left
+            MyGraph.Dock = DockStyle.Fill
+            MyForm.Controls.Add(MyGraph)
+            MyGraph.BringToFront()
+            MyGraph.ExecuteQuery()
+            MyForm.Show()
+            Application.DoEvents()
+            Dim MyText As String = Nothing
+            MyForm.C1SuperTooltip.OwnerDraw = True
+            AddHandler MyForm.C1SuperTooltip.Draw, Sub(S, E) MyText = E.ToolTipText
+
+            ' The grid's first column is 2023, the table's row 1; its one row the sales, column 2.
+            MouseMove.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.None, 0, MyGraph.Width \ 4, MyGraph.Height \ 2, 0)})
+            For MyPass As Integer = 1 To 5
+                Application.DoEvents()
+            Next
+
+            Assert.NotNull(MyText)
+            Assert.Contains("2023", MyText)
+            Assert.Contains(CStr(MySample.Table(1, 2)), MyText)
         End Using
     End Sub
 
