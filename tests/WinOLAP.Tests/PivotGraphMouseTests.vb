@@ -4,7 +4,8 @@ Imports Xunit
 ''' <summary>
 ''' A line graph of a pivot table's measures over the sample cube, on a form that shows tooltips:
 ''' the point under the mouse shows the table's tooltip of the cell it draws (its measure, value and
-''' members), and a right click on it opens the table's menu of that cell; the same tooltip shows
+''' members), a legend entry shows its row's values, and a right click on a point opens the table's
+''' menu of its cell; the same tooltip shows
 ''' over a bar of the 3D graph of a measure.
 ''' </summary>
 Public Class PivotGraphMouseTests
@@ -51,6 +52,33 @@ Public Class PivotGraphMouseTests
             Assert.Contains("Sales Amount", MyText)
             Assert.Contains("2023", MyText)
             Assert.Contains(CStr(MySample.Table(1, 2)), MyText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ALegendEntryShowsItsRowsValues()
+        Using MyForm As New CurrentMemberGraphTests.HostForm() With {.Width = 600, .Height = 400}, MySample As New SamplePivotTable("SELECT CrossJoin({[Measures].[Sales Amount]}, [Date].[Calendar].[Year].MEMBERS) ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]", MyForm)
+            Dim MyY As Integer
+            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = ShowGraph(MyForm, MySample.Table, MyY)
+            MyGraph.Legend.Visible = True
+            MyGraph.Refresh()
+            Dim MyText As String = Nothing
+            MyForm.C1SuperTooltip.OwnerDraw = True
+            AddHandler MyForm.C1SuperTooltip.Draw, Sub(S, E) MyText = E.ToolTipText
+
+            ' The legend's first entry, at the top right, is the first category: its sales in each year.
+            MouseMove.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.None, 0, MyGraph.Width - 60, 14, 0)})
+            For MyPass As Integer = 1 To 5
+                Application.DoEvents()
+            Next
+
+            Dim MyRow As Integer = MyGraph.PivotGraphData.Legends(0).Index
+            Assert.NotNull(MyText)
+            Assert.Contains(CStr(MySample.Table(MyRow, 0)), MyText)
+            Assert.Contains("2023", MyText)
+            Assert.Contains(CStr(MySample.Table(MyRow, 1)), MyText)
+            Assert.Contains("2024", MyText)
+            Assert.Contains(CStr(MySample.Table(MyRow, 2)), MyText)
         End Using
     End Sub
 
