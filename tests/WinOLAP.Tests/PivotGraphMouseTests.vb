@@ -5,8 +5,7 @@ Imports Xunit
 ''' A line graph of a pivot table's measures over the sample cube, on a form that shows tooltips:
 ''' the point under the mouse shows the table's tooltip of the cell it draws (its measure, value and
 ''' members), a legend entry shows its row's values, and a right click on a point opens the table's
-''' menu of its cell; the same tooltip shows
-''' over a bar of the 3D graph of a measure.
+''' menu of its cell; the same tooltip and menu show over a bar of the 3D graph of a measure.
 ''' </summary>
 Public Class PivotGraphMouseTests
 
@@ -110,16 +109,20 @@ Public Class PivotGraphMouseTests
             Dim MyText As String = Nothing
             MyForm.C1SuperTooltip.OwnerDraw = True
             AddHandler MyForm.C1SuperTooltip.Draw, Sub(S, E) MyText = E.ToolTipText
+            Dim MyMenu As ContextMenuStrip = CType(GetType(Cydalio.Win.OLAP.PivotGraph3D).GetField("PopupMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyGraph), ContextMenuStrip)
 
             ' The grid's first column is 2023, the table's row 1; its one row the sales, column 2.
             MouseMove.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.None, 0, MyGraph.Width \ 4, MyGraph.Height \ 2, 0)})
             For MyPass As Integer = 1 To 5
                 Application.DoEvents()
             Next
+            MouseUp.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.Right, 1, MyGraph.Width \ 4, MyGraph.Height \ 2, 0)})
 
             Assert.NotNull(MyText)
             Assert.Contains("2023", MyText)
             Assert.Contains(CStr(MySample.Table(1, 2)), MyText)
+            Assert.Contains("Drill Through", MyMenu.Items.Cast(Of ToolStripItem)().Select(Function(I) I.Text))
+            MyMenu.Close()
         End Using
     End Sub
 
