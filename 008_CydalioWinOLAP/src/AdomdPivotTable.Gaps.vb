@@ -142,8 +142,9 @@ Partial Public Class AdomdPivotTable
     End Sub
 
     ''' <summary>
-    ''' Lays the cell set out on the grid: one fixed row for each member of a column tuple (the
-    ''' column headers), one fixed column for each member of a row tuple (the row headers), the
+    ''' Lays the cell set out on the grid, cleared of the last result's values, styles and user data:
+    ''' one fixed row for each member of a column tuple (the column headers), one fixed column for
+    ''' each member of a row tuple (the row headers), the
     ''' row levels' names in the corner, and each cell's formatted value where its row and column
     ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data;
     ''' the measures' exceptions then highlight their cells (as the left-out grid layout did).
@@ -161,7 +162,7 @@ Partial Public Class AdomdPivotTable
         Me.OnPropertyChanged(Me, PivotTableEvents.DisplayingCellset, Nothing)
         Me.BeginUpdate()
         Try
-            Me.Clear()
+            Me.Clear(C1.Win.C1FlexGrid.ClearFlags.All)
             Me.Rows.Count = MyHeaderRows + MyRowCount
             Me.Cols.Count = MyHeaderColumns + MyColumnCount
             Me.Rows.Fixed = MyHeaderRows

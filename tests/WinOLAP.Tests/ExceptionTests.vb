@@ -88,6 +88,24 @@ Public Class ExceptionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheHighlightFollowsTheNewResultWhenTheTableRunsAgain()
+        Using MySample As New SamplePivotTable(ProductQuantities)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyException As New PivotException(MyTable.PivotMeasures.Single().Name) With {.Connector = PivotExceptionConnector.PEC_Top, .Value = 1}
+            MyTable.PivotMeasures.Single().PivotExceptions.Add(MyException)
+            MyTable.ExecuteQuery()
+            SamplePivotTable.WaitForQuery(MyTable)
+            Assert.Equal({47.0}, Highlighted(MyTable, MyException))
+
+            ' The same products with the helmet (47) first: the row it had shows another product now.
+            MyTable.ExecuteQuery("SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].&[AC-HE], [Product].[Product].[Product].&[BK-M100], [Product].[Product].[Product].&[BK-R200], [Product].[Product].[Product].&[AC-WB], [Product].[Product].[Product].&[CL-JE]} ON ROWS FROM [Sales]")
+            SamplePivotTable.WaitForQuery(MyTable)
+            Assert.Equal(47.0, CDbl(MyTable.GetCellValue(MyTable.Rows.Fixed, MyTable.Cols.Fixed)))
+            Assert.Equal({47.0}, Highlighted(MyTable, MyException))
+        End Using
+    End Sub
+
     ''' <summary>The quantities are 47, 35, 33, 25 and 22 (average 32.4); the ranks are those of the cells to highlight, greatest first.</summary>
     <Theory>
     <InlineData(PivotExceptionConnector.PEC_Top, 2, "0,1")>
