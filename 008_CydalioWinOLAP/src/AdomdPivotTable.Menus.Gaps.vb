@@ -5,20 +5,157 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' A right-click on the grid: on a data cell, the cell's menu (OnShowPopupMenuForCell, which
-    ''' shows itself); on a row header holding a member, the menu of that row's members
-    ''' (OnShowPopupMenuForMembers: isolate, remove, drill), shown at the mouse when it has items.
+    ''' shows itself); on a header holding a measure, the measure's menu (OnShowPopupMenuForMeasure);
+    ''' on a column header holding a member, the member's menu (OnShowPopupMenuForMember); on a row
+    ''' header holding a member, the menu of that row's members (OnShowPopupMenuForMembers: isolate,
+    ''' remove, drill), shown at the mouse when it has items.
     ''' </summary>
     Protected Overrides Sub OnGridRightMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         If Me.IsBusy OrElse Me.MouseRow < 0 OrElse Me.MouseCol < 0 Then Exit Sub
         Dim MyRow As Integer = Me.MouseRow, MyCol As Integer = Me.MouseCol
         Me.PopupMenu.Items.Clear()
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(Me.GetUserData(MyRow, MyCol), Microsoft.AnalysisServices.AdomdClient.Member)
         If TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Cell Then
             Me.OnShowPopupMenuForCell(MyRow, MyCol, e, Me.PopupMenu, True)
-        ElseIf TypeOf Me.GetUserData(MyRow, MyCol) Is Microsoft.AnalysisServices.AdomdClient.Member AndAlso MyRow >= Me.Rows.Fixed AndAlso MyCol < Me.Cols.Fixed Then
+        ElseIf MyMember IsNot Nothing AndAlso (MyRow < Me.Rows.Fixed OrElse MyCol < Me.Cols.Fixed) AndAlso MyMember.LevelName = "[Measures].[MeasuresLevel]" Then
+            Me.OnShowPopupMenuForMeasure(MyRow, MyCol, MyMember, e)
+        ElseIf MyMember IsNot Nothing AndAlso MyRow < Me.Rows.Fixed Then
+            Me.OnShowPopupMenuForMember(MyRow, MyCol, MyMember, e)
+        ElseIf MyMember IsNot Nothing AndAlso MyCol < Me.Cols.Fixed Then
             Me.OnShowPopupMenuForMembers(MyRow, Me.PopupMenu, True)
             If Me.PopupMenu.Items.Count > 0 Then Me.PopupMenu.Show(Me, e.Location)
         End If
     End Sub
+
+    ''' <summary>
+    ''' A column header member's menu (plain, for .135's OnShowPopupMenuForMember over a layout and
+    ''' parser model nothing fills): isolate the member (or more members in the dialog); for a member
+    ''' with children, the drill menus; for one below its hierarchy's top, collapse it (or its whole
+    ''' level) into its parent; its hierarchy's members picked again in the filter members dialog;
+    ''' and, when its axis shows another hierarchy too, its hierarchy moved to the filter with the
+    ''' member as its filter. Shown at the mouse.
+    ''' </summary>
+    Private Sub OnShowPopupMenuForMember(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
+        If MyMember Is Nothing Then Exit Sub
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(CType(Me.Cube, Cydalio.Connectors.Olap.Cube), MyMember)
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
+        If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Me.PopupMenu.Items.Add(Me.GetIsolateMenu(MyMember))
+        If MyMember.ChildCount > 0 Then
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
+            Dim MyDrills As New List(Of KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))) From {
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToLevel, Sub(M, I) Me.PrepareInternalExpandLevelsMenu(M, I)),
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToNextLevel, Sub(M, I) Me.PrepareInternalExpandNextLevelsMenu(M, I)),
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.GoToChild, Sub(M, I) Me.PrepareInternalExpandSetLevelsMenu(M, I)),
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToLevelWithParent, Sub(M, I) Me.PrepareInternalExpandLevelsExtMenu(M, I)),
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToNextLevelWithParent, Sub(M, I) Me.PrepareInternalExpandNextLevelsExtMenu(M, I)),
+                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.GoToChildWithParent, Sub(M, I) Me.PrepareInternalExpandSetLevelsExtMenu(M, I))}
+            For Each MyDrill As KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem)) In MyDrills
+                Dim MyMenu As New ToolStripMenuItem(MyDrill.Key) With {.Tag = MyMember}
+                MyDrill.Value.Invoke(MyMember, MyMenu)
+                If MyMenu.DropDownItems.Count > 0 Then Me.PopupMenu.Items.Add(MyMenu)
+            Next
+        End If
+        If MyMember.Parent IsNot Nothing Then
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem("Collapse " & MyMember.Caption, Nothing, AddressOf OnMenuInternalCollapseMember) With {.Tag = MyMember})
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem("Collapse Level", Nothing, AddressOf OnMenuInternalCollapseSet) With {.Tag = MyMember})
+        End If
+        Me.PopupMenu.Items.Add(New ToolStripSeparator)
+        Me.PopupMenu.Items.Add(New ToolStripMenuItem("Add/Remove Members...", Nothing, AddressOf OnAddRemoveMembers) With {.Tag = MyHierarchy})
+        If Me.GetAxisParser(MyAxis).ParserHierarchies.Count > 1 Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Move to Filter", Nothing, AddressOf OnMoveMemberToFilter) With {.Tag = MyMember})
+        Me.PopupMenu.Show(Me, e.Location)
+    End Sub
+
+    ''' <summary>
+    ''' A measure header's menu (plain, for .108.2's OnShowPopupMenuForMeasure over a layout model
+    ''' nothing fills): isolate the measure (or more in the dialog), and add one of the cube's other
+    ''' measures after the shown ones. Shown at the mouse.
+    ''' </summary>
+    Private Sub OnShowPopupMenuForMeasure(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Dim MyParser As Cydalio.OlapParser.Parser = Me.GetMeasuresParser()
+        If MyMember Is Nothing OrElse MyParser Is Nothing Then Exit Sub
+        Me.PopupMenu.Items.Add(Me.GetIsolateMenu(MyMember))
+        Dim MyAddMenu As New ToolStripMenuItem("Add Measure")
+        For Each MyMeasure As Cydalio.Connectors.Olap.Measure In CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Measures
+            If Not MyParser.ParserObjects.Cast(Of Cydalio.OlapParser.ParserObject).Any(Function(O) O.UniqueName = MyMeasure.UniqueName) Then MyAddMenu.DropDownItems.Add(New ToolStripMenuItem(MyMeasure.Caption, Nothing, AddressOf OnAddMeasure) With {.Tag = MyMeasure})
+        Next
+        If MyAddMenu.DropDownItems.Count > 0 Then
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(MyAddMenu)
+        End If
+        Me.PopupMenu.Show(Me, e.Location)
+    End Sub
+
+    ''' <summary>The isolate submenu of a header member or measure: the member alone, or more members in the dialog.</summary>
+    Private Function GetIsolateMenu(ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member) As ToolStripMenuItem
+        Dim MyMenu As New ToolStripMenuItem(My.Resources.OnlyInColumn)
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem(MyMember.Caption, Nothing, AddressOf IsolateMember) With {.Tag = MyMember})
+        MyMenu.DropDownItems.Add(New ToolStripSeparator)
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem(My.Resources.ManageInColumn & "...", Nothing, AddressOf IsolateMemberMore) With {.Tag = MyMember})
+        Return MyMenu
+    End Function
+
+    ''' <summary>The collapse item of a member's menu: its shown siblings and their descendants give way to its parent; the table runs again.</summary>
+    Private Sub OnMenuInternalCollapseMember(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.CollapseMember(TryCast(TryCast(MySender, ToolStripItem)?.Tag, Microsoft.AnalysisServices.AdomdClient.Member), False)
+    End Sub
+
+    ''' <summary>The collapse-level item of a member's menu: each shown member of its level gives way to its parent; the table runs again.</summary>
+    Private Sub OnMenuInternalCollapseSet(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.CollapseMember(TryCast(TryCast(MySender, ToolStripItem)?.Tag, Microsoft.AnalysisServices.AdomdClient.Member), True)
+    End Sub
+
+    ''' <summary>The add/remove members item of a member's menu: its hierarchy's members picked again in the filter members dialog.</summary>
+    Private Sub OnAddRemoveMembers(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Cydalio.Connectors.Olap.Hierarchy)
+        If MyHierarchy IsNot Nothing Then Me.FilterDialog(MyHierarchy)
+    End Sub
+
+    ''' <summary>
+    ''' The move-to-filter item of a member's menu: the member's hierarchy leaves its axis and takes
+    ''' the member alone as its filter; the table runs again.
+    ''' </summary>
+    Private Sub OnMoveMemberToFilter(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Microsoft.AnalysisServices.AdomdClient.Member)
+        If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = CType(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(MyCube, MyMember)
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
+        Dim MyCubeMember As Cydalio.Connectors.Olap.Member = MyCube.MemberFromUniqueName(MyMember.UniqueName)
+        If MyHierarchy Is Nothing OrElse MyCubeMember Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Me.GetAxisParser(MyAxis).RemoveHierarchy(MyHierarchy)
+        Me.GetAxisParser(MyAxis).PrepareMdx(MyAxis, False)
+        mvarParserBuilder.FilterParser.ReplaceHierarchy(MyHierarchy, New Cydalio.OlapParser.ParserObject(MyCubeMember))
+        mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+    ''' <summary>The add-measure items of a measure's menu: the measure joins the shown ones on their axis; the table runs again.</summary>
+    Private Sub OnAddMeasure(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Dim MyMeasure As Cydalio.Connectors.Olap.Measure = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Cydalio.Connectors.Olap.Measure)
+        Dim MyParser As Cydalio.OlapParser.Parser = Me.GetMeasuresParser()
+        If MyMeasure Is Nothing OrElse MyParser Is Nothing Then Exit Sub
+        MyParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MyMeasure))
+        MyParser.PrepareMdx(If(MyParser Is mvarParserBuilder.ColumnParser, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow), False)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
+    ''' <summary>The parser of the table's query for an axis: the columns' or the rows'.</summary>
+    Private Function GetAxisParser(ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex) As Cydalio.OlapParser.Parser
+        Return If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser)
+    End Function
+
+    ''' <summary>The parser of the table's query that shows the measures (the columns' or the rows'); Nothing when neither does.</summary>
+    Private Function GetMeasuresParser() As Cydalio.OlapParser.Parser
+        If mvarParserBuilder Is Nothing Then Return Nothing
+        For Each MyParser As Cydalio.OlapParser.Parser In {mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser}
+            If MyParser.ParserObjects.Cast(Of Cydalio.OlapParser.ParserObject).Any(Function(O) TypeOf O.ServerObject Is Cydalio.Connectors.Olap.Measure) Then Return MyParser
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' An action of the cell's menu: a URL action goes to the host (RunAction); a drill-through
@@ -265,13 +402,32 @@ Partial Public Class AdomdPivotTable
     ''' of the selected member's level gives way to its parent (once); the table runs again.
     ''' </summary>
     Private Sub DrillUp()
-        Dim MyMember As Microsoft.AnalysisServices.AdomdClient.Member = TryCast(Me.GetUserData(Me.Row, Me.Col), Microsoft.AnalysisServices.AdomdClient.Member)
-        If MyMember Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Me.CollapseMember(TryCast(Me.GetUserData(Me.Row, Me.Col), Microsoft.AnalysisServices.AdomdClient.Member), True)
+    End Sub
+
+    ''' <summary>
+    ''' A shown member collapses into its parent on its axis: with MyWholeSet each shown member of
+    ''' its level gives way to its parent, else its shown siblings and their descendants do (once);
+    ''' the table runs again. Nothing for a member without a parent or on no axis.
+    ''' </summary>
+    Private Sub CollapseMember(ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal MyWholeSet As Boolean)
+        If MyMember Is Nothing OrElse MyMember.Parent Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyMember)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(Me.Cube, MyMember)
         If MyHierarchy Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
-        Me.SetAxisMembers(MyHierarchy, MyAxis, Me.GetShownMembers(MyHierarchy, MyAxis).Select(Function(M) If(M.LevelName = MyMember.LevelName AndAlso M.Parent IsNot Nothing, M.Parent.UniqueName, M.UniqueName)))
+        Dim MyParentName As String = MyMember.Parent.UniqueName
+        Me.SetAxisMembers(MyHierarchy, MyAxis, Me.GetShownMembers(MyHierarchy, MyAxis).Select(Function(M) If(MyWholeSet, If(M.LevelName = MyMember.LevelName AndAlso M.Parent IsNot Nothing, M.Parent.UniqueName, M.UniqueName), If(IsDescendantOf(M, MyParentName), MyParentName, M.UniqueName))))
     End Sub
+
+    ''' <summary>Whether a member lies below the member of the given unique name.</summary>
+    Private Shared Function IsDescendantOf(ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal MyAncestorName As String) As Boolean
+        Dim MyParent As Microsoft.AnalysisServices.AdomdClient.Member = MyMember.Parent
+        Do While MyParent IsNot Nothing
+            If MyParent.UniqueName = MyAncestorName Then Return True
+            MyParent = MyParent.Parent
+        Loop
+        Return False
+    End Function
 
 #End Region
 
