@@ -126,10 +126,9 @@ Partial Public Class AdomdPivotTable
         If MyHierarchy Is Nothing OrElse MyCubeMember Is Nothing OrElse MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
         Me.GetAxisParser(MyAxis).RemoveHierarchy(MyHierarchy)
         Me.GetAxisParser(MyAxis).PrepareMdx(MyAxis, False)
-        mvarParserBuilder.FilterParser.ReplaceHierarchy(MyHierarchy, New Cydalio.OlapParser.ParserObject(MyCubeMember))
-        mvarParserBuilder.FilterParser.PrepareWhereMdx(True)
-        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
-        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+        mvarParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
+        mvarParserBuilder.FilterParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MyCubeMember))
+        Me.ExecuteFilterAxis()
     End Sub
 
     ''' <summary>The add-measure items of a measure's menu: the measure joins the shown ones on their axis; the table runs again.</summary>

@@ -66,4 +66,27 @@ Public Class HeaderMenuTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AColumnMembersMoveToFilterItemFiltersTheTableByTheMember()
+        Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
+            Dim MyTable As PivotTable = MySample.Table
+            Dim MyCube As Cube = CType(MyTable.Cube, Cube)
+            Dim MyBuilder As New ParserBuilder(MyCube)
+            MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Dimensions("[Date]").Hierarchies(0).Levels(1)))
+            MyBuilder.ColumnParser.AddParserObject(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
+            MyBuilder.RowParser.AddParserObject(New ParserObject(MyCube.Dimensions("[Product]").Hierarchies(0).Levels(1)))
+            MyBuilder.ColumnParser.PrepareMdx(PivotAxisIndex.Columns)
+            MyBuilder.RowParser.PrepareMdx(PivotAxisIndex.Rows)
+            MyTable.ExecuteQuery(MyBuilder)
+            SamplePivotTable.WaitForQuery(MyTable)
+            MyForm.Show()
+            Assert.Equal("52,800.00", CStr(MyTable(2, 1)))
+
+            ' 2023 goes to the filter: the columns keep the measure alone, its cells 2023's.
+            Click(MyTable, Item(RightClick(MyTable, 0, 1).Items, "Move to Filter"))
+            Assert.Equal({"Sales Amount"}, ColumnCaptions(MyTable))
+            Assert.Equal({"52,800.00", "909.00", "250.00"}, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1)), CStr(MyTable(3, 1))})
+        End Using
+    End Sub
+
 End Class
