@@ -33,7 +33,7 @@ Partial Public Class AdomdPivotTable
     ''' with children, the drill menus; for one below its hierarchy's top, collapse it (or its whole
     ''' level) into its parent; its hierarchy's members picked again in the filter members dialog;
     ''' and, when its axis shows another hierarchy too, its hierarchy moved to the filter with the
-    ''' member as its filter. Shown at the mouse.
+    ''' member as its filter; rows and columns changed over. Shown at the mouse.
     ''' </summary>
     Private Sub OnShowPopupMenuForMember(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
         If MyMember Is Nothing Then Exit Sub
@@ -64,13 +64,14 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Add(New ToolStripSeparator)
         Me.PopupMenu.Items.Add(New ToolStripMenuItem("Add/Remove Members...", Nothing, AddressOf OnAddRemoveMembers) With {.Tag = MyHierarchy})
         If Me.GetAxisParser(MyAxis).ParserHierarchies.Count > 1 Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Move to Filter", Nothing, AddressOf OnMoveMemberToFilter) With {.Tag = MyMember})
+        If mvarParserBuilder.IsChangesAxisEnabled Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Change Axis", Nothing, AddressOf OnChangeAxis))
         Me.PopupMenu.Show(Me, e.Location)
     End Sub
 
     ''' <summary>
     ''' A measure header's menu (plain, for .108.2's OnShowPopupMenuForMeasure over a layout model
-    ''' nothing fills): isolate the measure (or more in the dialog), and add one of the cube's other
-    ''' measures after the shown ones. Shown at the mouse.
+    ''' nothing fills): isolate the measure (or more in the dialog), add one of the cube's other
+    ''' measures after the shown ones, and change rows and columns over. Shown at the mouse.
     ''' </summary>
     Private Sub OnShowPopupMenuForMeasure(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim MyParser As Cydalio.OlapParser.Parser = Me.GetMeasuresParser()
@@ -83,6 +84,10 @@ Partial Public Class AdomdPivotTable
         If MyAddMenu.DropDownItems.Count > 0 Then
             Me.PopupMenu.Items.Add(New ToolStripSeparator)
             Me.PopupMenu.Items.Add(MyAddMenu)
+        End If
+        If mvarParserBuilder.IsChangesAxisEnabled Then
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(New ToolStripMenuItem("Change Axis", Nothing, AddressOf OnChangeAxis))
         End If
         Me.PopupMenu.Show(Me, e.Location)
     End Sub
@@ -129,6 +134,11 @@ Partial Public Class AdomdPivotTable
         mvarParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
         mvarParserBuilder.FilterParser.AddParserObject(New Cydalio.OlapParser.ParserObject(MyCubeMember))
         Me.ExecuteFilterAxis()
+    End Sub
+
+    ''' <summary>The change-axis item of a member's or measure's menu: rows and columns change places.</summary>
+    Private Sub OnChangeAxis(ByVal MySender As Object, ByVal e As System.EventArgs)
+        Me.DoThisOperation(PivotTableOperations.ChangeAxis, Nothing)
     End Sub
 
     ''' <summary>The add-measure items of a measure's menu: the measure joins the shown ones on their axis; the table runs again.</summary>

@@ -67,7 +67,7 @@ Public Class HeaderMenuTests
     End Sub
 
     <Fact>
-    Public Sub AColumnMembersMoveToFilterItemFiltersTheTableByTheMember()
+    Public Sub AColumnMembersMoveToFilterAndAMeasuresChangeAxisItemsChangeTheQuery()
         Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
             Dim MyCube As Cube = CType(MyTable.Cube, Cube)
@@ -86,6 +86,10 @@ Public Class HeaderMenuTests
             Click(MyTable, Item(RightClick(MyTable, 0, 1).Items, "Move to Filter"))
             Assert.Equal({"Sales Amount"}, ColumnCaptions(MyTable))
             Assert.Equal({"52,800.00", "909.00", "250.00"}, {CStr(MyTable(1, 1)), CStr(MyTable(2, 1)), CStr(MyTable(3, 1))})
+
+            ' The measure's Change Axis: the categories go to the columns, the measure to the rows.
+            Click(MyTable, Item(RightClick(MyTable, 0, 1).Items, "Change Axis"))
+            Assert.Equal({"Bikes", "Accessories", "Clothing"}, ColumnCaptions(MyTable))
         End Using
     End Sub
 
