@@ -31,7 +31,7 @@ Partial Public Class AdomdPivotTable
     ''' A column header member's menu (plain, for .135's OnShowPopupMenuForMember over a layout and
     ''' parser model nothing fills): isolate the member (or more members in the dialog); for a member
     ''' with children, the drill menus; for one below its hierarchy's top, collapse it (or its whole
-    ''' level) into its parent; its hierarchy's members picked again in the filter members dialog;
+    ''' level) into its parent; its hierarchy's members picked again in the design hierarchy dialog;
     ''' and, when its axis shows another hierarchy too, its hierarchy moved to the filter with the
     ''' member as its filter; rows and columns changed over. Shown at the mouse.
     ''' </summary>
@@ -111,10 +111,16 @@ Partial Public Class AdomdPivotTable
         Me.CollapseMember(TryCast(TryCast(MySender, ToolStripItem)?.Tag, Microsoft.AnalysisServices.AdomdClient.Member), True)
     End Sub
 
-    ''' <summary>The add/remove members item of a member's menu: its hierarchy's members picked again in the filter members dialog.</summary>
+    ''' <summary>
+    ''' The add/remove members item of a member's menu: the members its hierarchy's axis holds,
+    ''' picked again in the design hierarchy dialog (GetAddRemoveMembers), take their place; the
+    ''' table runs again.
+    ''' </summary>
     Private Sub OnAddRemoveMembers(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Cydalio.Connectors.Olap.Hierarchy)
-        If MyHierarchy IsNot Nothing Then Me.FilterDialog(MyHierarchy)
+        If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyHierarchy)
+        If MyAxis <> Cydalio.Olap.Data.PivotAxisIndex.None Then Me.SetAxisObjects(MyHierarchy, MyAxis, Me.GetAddRemoveMembers(MyHierarchy))
     End Sub
 
     ''' <summary>

@@ -6,8 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The pivot grid's right-click menus of a column header's member and of a measure's header over
-''' the sample cube (years on the columns, a measure on the rows): a member's drill and collapse
-''' items and a measure's add-measure and isolate items change the table's query, which runs again.
+''' the sample cube: a member's drill, collapse, add/remove members and move to filter items and a
+''' measure's add measure, isolate and change axis items change the table's query, which runs again.
 ''' </summary>
 Public Class HeaderMenuTests
 
@@ -36,7 +36,7 @@ Public Class HeaderMenuTests
     End Sub
 
     <Fact>
-    Public Sub AColumnMembersMenuDrillsAndCollapsesAndAMeasuresMenuAddsAndIsolatesAMeasure()
+    Public Sub AColumnMembersMenuDrillsCollapsesAndPicksMembersAndAMeasuresMenuAddsAndIsolatesAMeasure()
         Using MyForm As New Form() With {.Width = 400, .Height = 300}, MySample As New SamplePivotTable("SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyTable As PivotTable = MySample.Table
             Dim MyCube As Cube = CType(MyTable.Cube, Cube)
@@ -57,6 +57,20 @@ Public Class HeaderMenuTests
             ' Collapse a quarter: its shown siblings give way to their parent again.
             Click(MyTable, Item(RightClick(MyTable, 0, 2).Items, "Collapse Q2 2023"))
             Assert.Equal({"2023", "2024"}, ColumnCaptions(MyTable))
+
+            ' Add/remove members: 2023 unchecked in the design hierarchy dialog leaves 2024 alone.
+            Dim MyTimer As New Timer() With {.Interval = 50}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyDialog As Cydalio.Win.OLAP.Source.DialogDesignHierarchy = Application.OpenForms.OfType(Of Cydalio.Win.OLAP.Source.DialogDesignHierarchy).FirstOrDefault()
+                                         If MyDialog Is Nothing Then Exit Sub
+                                         MyTimer.Stop()
+                                         CType(MyDialog.Controls.Find("lvSelectedMembers", True).Single(), ListView).Items(0).Checked = False
+                                         MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(B) B.Name = "ButtonOK").PerformClick()
+                                     End Sub
+            MyTimer.Start()
+            Click(MyTable, Item(RightClick(MyTable, 0, 1).Items, "Add/Remove Members..."))
+            MyTimer.Dispose()
+            Assert.Equal({"2024"}, ColumnCaptions(MyTable))
 
             ' The measure's header: another measure of the cube joins it on the rows.
             Click(MyTable, Item(Item(RightClick(MyTable, 1, 0).Items, "Add Measure").DropDownItems, "Quantity"))
