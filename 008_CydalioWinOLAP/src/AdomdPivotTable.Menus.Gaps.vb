@@ -43,16 +43,15 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Add(Me.GetIsolateMenu(MyMember))
         If MyMember.ChildCount > 0 Then
             Me.PopupMenu.Items.Add(New ToolStripSeparator)
-            Dim MyDrills As New List(Of KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))) From {
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToLevel, Sub(M, I) Me.PrepareInternalExpandLevelsMenu(M, I)),
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToNextLevel, Sub(M, I) Me.PrepareInternalExpandNextLevelsMenu(M, I)),
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.GoToChild, Sub(M, I) Me.PrepareInternalExpandSetLevelsMenu(M, I)),
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToLevelWithParent, Sub(M, I) Me.PrepareInternalExpandLevelsExtMenu(M, I)),
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.DrillToNextLevelWithParent, Sub(M, I) Me.PrepareInternalExpandNextLevelsExtMenu(M, I)),
-                New KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem))(My.Resources.GoToChildWithParent, Sub(M, I) Me.PrepareInternalExpandSetLevelsExtMenu(M, I))}
-            For Each MyDrill As KeyValuePair(Of String, Action(Of Microsoft.AnalysisServices.AdomdClient.Member, ToolStripMenuItem)) In MyDrills
-                Dim MyMenu As New ToolStripMenuItem(MyDrill.Key) With {.Tag = MyMember}
-                MyDrill.Value.Invoke(MyMember, MyMenu)
+            Dim MyMenus As ToolStripMenuItem() = {New ToolStripMenuItem(My.Resources.DrillToLevel) With {.Tag = MyMember}, New ToolStripMenuItem(My.Resources.DrillToNextLevel) With {.Tag = MyMember}, New ToolStripMenuItem(My.Resources.GoToChild) With {.Tag = MyMember},
+                New ToolStripMenuItem(My.Resources.DrillToLevelWithParent) With {.Tag = MyMember}, New ToolStripMenuItem(My.Resources.DrillToNextLevelWithParent) With {.Tag = MyMember}, New ToolStripMenuItem(My.Resources.GoToChildWithParent) With {.Tag = MyMember}}
+            Me.PrepareInternalExpandLevelsMenu(MyMember, MyMenus(0))
+            Me.PrepareInternalExpandNextLevelsMenu(MyMember, MyMenus(1))
+            Me.PrepareInternalExpandSetLevelsMenu(MyMember, MyMenus(2))
+            Me.PrepareInternalExpandLevelsExtMenu(MyMember, MyMenus(3))
+            Me.PrepareInternalExpandNextLevelsExtMenu(MyMember, MyMenus(4))
+            Me.PrepareInternalExpandSetLevelsExtMenu(MyMember, MyMenus(5))
+            For Each MyMenu As ToolStripMenuItem In MyMenus
                 If MyMenu.DropDownItems.Count > 0 Then Me.PopupMenu.Items.Add(MyMenu)
             Next
         End If
