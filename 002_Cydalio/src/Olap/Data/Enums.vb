@@ -336,6 +336,8 @@ Public Enum PivotExceptionConnector
     TopPercent = PEC_TopPercent
     Bottom = PEC_Bottom
     BottomPercent = PEC_BottomPercent
+    TopItems = PEC_Top
+    BottomItems = PEC_Bottom
     AboveAverage = PEC_AboveAverage
     BelowAverage = PEC_BelowAverage
     PivotExceptionEqual = PEC_Equal
