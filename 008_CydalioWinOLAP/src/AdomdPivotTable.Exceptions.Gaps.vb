@@ -71,7 +71,15 @@ Partial Public Class AdomdPivotTable
             MyDialog.ShowDialog(Me)
             If MyDialog.DialogOk Then MyException = MyDialog.PivotException
         End Using
-        If MyException Is Nothing Then Exit Sub
+        Me.AddException(MyPivotMeasure, MyException)
+    End Sub
+
+    ''' <summary>
+    ''' A ready exception (from the dialog, or one of 011's top, bottom and average ribbon presets)
+    ''' joins its measure's exceptions and highlights its cells.
+    ''' </summary>
+    Private Sub AddException(ByVal MyPivotMeasure As PivotMeasure, ByVal MyException As PivotException)
+        If MyPivotMeasure Is Nothing OrElse MyException Is Nothing Then Exit Sub
         MyPivotMeasure.PivotExceptions.Add(MyException)
         Me.BeginUpdate()
         Me.DisplayExceptions(MyPivotMeasure, MyException)

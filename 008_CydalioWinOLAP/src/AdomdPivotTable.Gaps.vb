@@ -489,6 +489,8 @@ Partial Public Class AdomdPivotTable
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.Exception_Create
+                ' A measure opens the exceptions dialog; a ready exception joins the measure it names.
+                If TypeOf MyObject Is Cydalio.Olap.Data.PivotException AndAlso Me.PivotMeasures IsNot Nothing Then Me.AddException(Me.PivotMeasures(CType(MyObject, Cydalio.Olap.Data.PivotException).MeasureName), CType(MyObject, Cydalio.Olap.Data.PivotException))
                 Me.CreateException(TryCast(MyObject, Cydalio.Olap.Data.PivotMeasure))
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
