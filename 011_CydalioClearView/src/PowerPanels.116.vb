@@ -264,6 +264,7 @@ Partial Public Class PowerPanels
 
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
         Me.PrepareLicenceMenus()
+        Me.PrepareConditionalMenus()
 
         mvarCmdArgs = MyCmdArgs
 

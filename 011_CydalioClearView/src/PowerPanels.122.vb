@@ -158,14 +158,14 @@ Partial Public Class PowerPanels
             Dim Tmp As System.Type
             Dim IsNull As Boolean
             Dim MyUIsValid As Boolean
-            IsNull = Me.ActiveMdiChild Is Nothing
+            IsNull = Me.DockingTabFill.SelectedTab Is Nothing
             If IsNull Then GoTo NoTypeImplemented
             ' The interface is looked up by its full type name. Nothing means the active child is
             ' not a document.
-            Tmp = Me.ActiveMdiChild.GetType().GetInterface(GetType(IBaseDocument).ToString)
+            Tmp = Me.DockingTabFill.SelectedTab.GetType().GetInterface(GetType(IBaseDocument).ToString)
             MyUIsValid = Tmp IsNot Nothing AndAlso Tmp.IsInterface
             If Not MyUIsValid Then GoTo NoTypeImplemented
-            MyCurrentDocument = CType(Me.ActiveMdiChild, IBaseDocument)
+            MyCurrentDocument = CType(Me.DockingTabFill.SelectedTab, IBaseDocument)
             GoTo ExitProcess
 NoTypeImplemented:
             MyCurrentDocument = Nothing
