@@ -265,6 +265,7 @@ Partial Public Class PowerPanels
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
         Me.PrepareLicenceMenus()
         Me.PrepareConditionalMenus()
+        Me.PrepareSegAnalysisRibbonMenus()
 
         mvarCmdArgs = MyCmdArgs
 

@@ -3262,7 +3262,7 @@ Partial Class PowerPanels
         Me.rbtnSegmentationExplorer.Text = "Segmentation Explorer"
         Me.rbtnSegmentationExplorer.LargeImage = New System.Drawing.Bitmap(32, 32)
         Me.rbtnSegmentationExplorer.SmallImage = New System.Drawing.Bitmap(16, 16)
-        Me.RGSegmentationAnalysisSettings.Items.Add(Me.rbtnSegmentationExplorer)
+        Me.RGSegmentationSelectedMeasure3.Items.Add(Me.rbtnSegmentationExplorer)
         '
         'RGGraphPlotArea
         '
