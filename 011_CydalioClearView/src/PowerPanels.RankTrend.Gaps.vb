@@ -1,0 +1,61 @@
+Imports C1.Win.C1Ribbon
+Imports Cydalio.Win.OLAP
+
+' The rank trend tab's menus through the names the main window holds. The first commit's InitialiseRankTrendMenus and
+' OnShowDesigner (PowerPanels.RankTrendTable.2.vb) and OnRankTrendMenuClick (PowerPanels.83.vb) rest on another ribbon
+' and rank data design and stay out of the build (README).
+Partial Public Class PowerPanels
+
+    ''' <summary>
+    ''' Builds the rank trend tab's Show group (statistics; its launcher opens the rank trend explorer) and Sparklines
+    ''' group (rank and data behaviour and trend) once, each item handled by OnRankTrendMenuClick, and sets their check
+    ''' boxes from the table's options.
+    ''' </summary>
+    Private Sub InitialiseRankTrendMenus(ByVal MySender As RankTrendTable)
+        If RGRankTrendShow Is Nothing Then
+            RGRankTrendShow = New RibbonGroup With {.Name = "RGRankTrendShow", .Text = "Show", .HasLauncherButton = True}
+            RTBShowRankTrendStatistics = New RibbonCheckBox("Statistics") With {.Name = "RTBShowRankTrendStatistics"}
+            RGRankTrendShow.Items.Add(RTBShowRankTrendStatistics)
+            RTRankTrend.Groups.Add(RGRankTrendShow)
+            RGRankTrendSparkline = New RibbonGroup With {.Name = "RGRankTrendSparkline", .Text = "Sparklines"}
+            RTBShowRankTrendRankBehaviour = New RibbonCheckBox("Rank Behaviour") With {.Name = "RTBShowRankTrendRankBehaviour"}
+            RTBShowRankTrendRankTrend = New RibbonCheckBox("Rank Trend") With {.Name = "RTBShowRankTrendRankTrend"}
+            RTBShowRankTrendDataBehaviour = New RibbonCheckBox("Data Behaviour") With {.Name = "RTBShowRankTrendDataBehaviour"}
+            RTBShowRankTrendDataTrend = New RibbonCheckBox("Data Trend") With {.Name = "RTBShowRankTrendDataTrend"}
+            RGRankTrendSparkline.Items.AddRange(New RibbonItem() {RTBShowRankTrendRankBehaviour, RTBShowRankTrendRankTrend, New RibbonSeparator(), RTBShowRankTrendDataBehaviour, RTBShowRankTrendDataTrend})
+            RTRankTrend.Groups.Add(RGRankTrendSparkline)
+            AddHandler RGRankTrendShow.DialogLauncherClick, AddressOf OnRankTrendMenuClick
+            For Each MyCheckBox As RibbonCheckBox In New RibbonCheckBox() {RTBShowRankTrendStatistics, RTBShowRankTrendRankBehaviour, RTBShowRankTrendRankTrend, RTBShowRankTrendDataBehaviour, RTBShowRankTrendDataTrend}
+                AddHandler MyCheckBox.Click, AddressOf OnRankTrendMenuClick
+            Next
+        End If
+        RTBShowRankTrendStatistics.Checked = MySender.ShowStatistics
+        RTBShowRankTrendRankBehaviour.Checked = MySender.ShowRankBehaviour
+        RTBShowRankTrendRankTrend.Checked = MySender.ShowRankTrend
+        RTBShowRankTrendDataBehaviour.Checked = MySender.ShowDataBehaviour
+        RTBShowRankTrendDataTrend.Checked = MySender.ShowDataTrend
+    End Sub
+
+    ''' <summary>
+    ''' The rank trend menus act on the current rank trend table: the Show group's launcher opens the rank trend
+    ''' explorer, and each check box shows or hides its columns of the table.
+    ''' </summary>
+    Private Sub OnRankTrendMenuClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim MyRankTrendTable As RankTrendTable = Me.RankTrendTable
+        If MySender Is Nothing OrElse MyRankTrendTable Is Nothing Then Exit Sub
+        If MySender Is RGRankTrendShow Then
+            Me.ShowExplorer(Me.RankTrendExplorer)
+        ElseIf MySender Is RTBShowRankTrendStatistics Then
+            MyRankTrendTable.ShowStatistics = RTBShowRankTrendStatistics.Checked
+        ElseIf MySender Is RTBShowRankTrendRankBehaviour Then
+            MyRankTrendTable.ShowRankBehaviour = RTBShowRankTrendRankBehaviour.Checked
+        ElseIf MySender Is RTBShowRankTrendRankTrend Then
+            MyRankTrendTable.ShowRankTrend = RTBShowRankTrendRankTrend.Checked
+        ElseIf MySender Is RTBShowRankTrendDataBehaviour Then
+            MyRankTrendTable.ShowDataBehaviour = RTBShowRankTrendDataBehaviour.Checked
+        ElseIf MySender Is RTBShowRankTrendDataTrend Then
+            MyRankTrendTable.ShowDataTrend = RTBShowRankTrendDataTrend.Checked
+        End If
+    End Sub
+
+End Class
