@@ -266,6 +266,9 @@ Partial Public Class PowerPanels
         Me.PrepareLicenceMenus()
         Me.PrepareConditionalMenus()
         Me.PrepareSegAnalysisRibbonMenus()
+        Me.PrepareLowAreaMenus()
+        Me.PrepareHighAreaMenus()
+        Me.PrepareDistibutionMenus(False)
 
         mvarCmdArgs = MyCmdArgs
 

@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from PowerPanels.13.vb.
+' Left out (README): PrepareDistibutionMenus, which the window's constructor starts, and OnDistributionExplorer, which its items call, rest on names no part holds (a group RGDistribution, CreateDistributionPivotList/MeasureList/RangeList, EnableDistributionMenus, SetDistributionSelectedText, OnDistributionCheckChanged, the explorer's CheckAll/UnCheckAll); both are written plainly in PowerPanels.Distribution.Gaps.vb; moved line for line from PowerPanels.13.vb.
 
 Imports C1.Win.C1Ribbon
 Imports Cydalio.ClearView.PowerPanels

@@ -24,14 +24,14 @@ Partial Public Class PowerPanels
         Dim iSegment As Integer
         Dim oTarget As DistributionRange
 
-        oTable = CType(GetCurrentProduct(), PivotTable)
+        oTable = Me.PivotTable
         If oTable Is Nothing Then
             Exit Sub
         End If
-        If oTable.Measures Is Nothing Then
+        If oTable.PivotMeasures Is Nothing Then
             Exit Sub
         End If
-        If oTable.Measures.Count <= 0 Then
+        If oTable.PivotMeasures.Count <= 0 Then
             Exit Sub
         End If
 
@@ -46,9 +46,9 @@ Partial Public Class PowerPanels
         oMeasure = CType(RSBDistributionSelected.Tag, Cydalio.Olap.Data.PivotMeasure)
         ' Values are computed only on demand, so a measure that already has values is not
         ' recalculated.
-        If oMeasure.Values Is Nothing Then
+        If oMeasure.Data Is Nothing Then
             oTable.PrepareDescriptiveStatistics(oMeasure)
-            oMeasure.Calculate()
+            oMeasure.PrepareDescriptiveStatistics()
         End If
 
         oDistributionAnalysis = CType(oMeasure.DistributionAnalysis, Cydalio.Olap.Data.IDistributionAnalysis)
@@ -57,11 +57,11 @@ Partial Public Class PowerPanels
         End If
 
         ' Resetting the balance value first means it stays 0 when no parameter button is checked.
-        oDistributionAnalysis.IQRange = 0
+        oDistributionAnalysis.ReferenceValue = 0
 
-        If oMeasure.Values Is Nothing Then
+        If oMeasure.Data Is Nothing Then
             oTable.PrepareDescriptiveStatistics(oMeasure)
-            oMeasure.Calculate()
+            oMeasure.PrepareDescriptiveStatistics()
         End If
 
         oStats = CType(oMeasure.DescriptiveStatistics, Cydalio.Common.Math.Statistics.DescriptiveStatistics)
@@ -73,77 +73,77 @@ Partial Public Class PowerPanels
         ' the menu text keep their previous values.
         Select Case True
             Case RBParameters_Mean.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Mean
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Mean
                 RMParameters.Text = RBParameters_Mean.Text
 
             Case RBParameters_Median.Checked
-                oDistributionAnalysis.IQRange = oStats.Median
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Median
+                oDistributionAnalysis.ReferenceValue = oStats.Median
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Median
                 RMParameters.Text = RBParameters_Median.Text
 
             Case RBParameters_0315_Average.Checked
                 ' With a mean of 200, the balance value is about 63.
-                oDistributionAnalysis.IQRange = oStats.Mean * 0.31499999999999995
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average0315
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage * 0.31499999999999995
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average_68_LOW
                 RMParameters.Text = RBParameters_0315_Average.Text
 
             Case RBParameters_1685_Average.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean * 1.685
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average1685
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage * 1.685
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average_68_HIGH
                 RMParameters.Text = RBParameters_1685_Average.Text
 
             Case RBParameters_005_Average.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean * 0.050000000000000044
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average005
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage * 0.050000000000000044
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average_95_LOW
                 RMParameters.Text = RBParameters_005_Average.Text
 
             Case RBParameters_195Average.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean * 1.95
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average195
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage * 1.95
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Average_95_HIGH
                 RMParameters.Text = RBParameters_195Average.Text
 
             Case RBParameters_Average_STdDev.Checked
                 ' With a mean of 50 and a standard deviation of 20, this gives 30. The
                 ' three-deviation variant gives -10, so the balance value can be negative.
-                oDistributionAnalysis.IQRange = oStats.Mean - oStats.StandardDeviation
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.AverageMinusStdDev
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage - oStats.StdDev
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.StdDev_1_LOW
                 RMParameters.Text = RBParameters_Average_STdDev.Text
 
             Case RBParameters_Average_And_StdDev.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean + oStats.StandardDeviation
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.AveragePlusStdDev
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage + oStats.StdDev
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.StdDev_1_HIGH
                 RMParameters.Text = RBParameters_Average_And_StdDev.Text
 
             Case RBParameters_Average_3_StdDev.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean - 3 * oStats.StandardDeviation
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.AverageMinus3StdDev
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage - 3 * oStats.StdDev
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.StdDev_3_LOW
                 RMParameters.Text = RBParameters_Average_3_StdDev.Text
 
             Case RBParameters_Average_And_3_StdDev.Checked
-                oDistributionAnalysis.IQRange = oStats.Mean + 3 * oStats.StandardDeviation
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.AveragePlus3StdDev
+                oDistributionAnalysis.ReferenceValue = oStats.MeanAverage + 3 * oStats.StdDev
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.StdDev_3_HIGH
                 RMParameters.Text = RBParameters_Average_And_3_StdDev.Text
 
             Case RBParameters_20_Maximum.Checked
                 ' With a maximum of 500, this gives 100.
-                oDistributionAnalysis.IQRange = 0.2 * oStats.Maximum
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Maximum20
+                oDistributionAnalysis.ReferenceValue = 0.2 * oStats.Max
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Max_20
                 RMParameters.Text = RBParameters_20_Maximum.Text
 
             Case RBParameters_40_Maximum.Checked
-                oDistributionAnalysis.IQRange = 0.4 * oStats.Maximum
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Maximum40
+                oDistributionAnalysis.ReferenceValue = 0.4 * oStats.Max
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Max_40
                 RMParameters.Text = RBParameters_40_Maximum.Text
 
             Case RBParameters_60_Maximum.Checked
-                oDistributionAnalysis.IQRange = 0.6 * oStats.Maximum
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Maximum60
+                oDistributionAnalysis.ReferenceValue = 0.6 * oStats.Max
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Max_60
                 RMParameters.Text = RBParameters_60_Maximum.Text
 
             Case RBParameters_80_Maximum.Checked
-                oDistributionAnalysis.IQRange = 0.8 * oStats.Maximum
-                oDistributionAnalysis.MeanValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Maximum80
+                oDistributionAnalysis.ReferenceValue = 0.8 * oStats.Max
+                oDistributionAnalysis.BalanceValueType = Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Max_80
                 RMParameters.Text = RBParameters_80_Maximum.Text
         End Select
 
@@ -177,16 +177,16 @@ Partial Public Class PowerPanels
                 iHighSegments = 25
         End Select
 
-        oDistributionAnalysis.LowAreaSegments = iLowSegments
-        oDistributionAnalysis.HighAreaSegments = iHighSegments
+        oDistributionAnalysis.LowSegments = iLowSegments
+        oDistributionAnalysis.HighSegments = iHighSegments
 
         ' An early exit here leaves the Ranges list from the previous run in place, because Ranges
         ' is cleared only further down.
-        dSegments = oStats.GetSegments(iLowSegments, iHighSegments, oDistributionAnalysis.IQRange)
+        dSegments = oStats.GetSplittedFrequencyRanges(iLowSegments, iHighSegments, oDistributionAnalysis.ReferenceValue)
         If dSegments Is Nothing Then
             Exit Sub
         End If
-        oDistributionAnalysis.Segments = dSegments
+        oDistributionAnalysis.RangeData = dSegments
 
         ' ReDim takes an upper bound, so each array holds exactly the number of segments.
         ReDim aLowColors(iLowSegments - 1)
@@ -197,8 +197,8 @@ Partial Public Class PowerPanels
         CreateGradientColors(aLowColors, RCPLowAreaColor.Color, RCPReferenceColor.Color)
         CreateGradientColors(aHighColors, RCPReferenceColor.Color, RCPHighAreaColor.Color)
 
-        oDistributionAnalysis.LowAreaColor = RCPLowAreaColor.Color
-        oDistributionAnalysis.HighAreaColor = RCPHighAreaColor.Color
+        oDistributionAnalysis.LowColor = RCPLowAreaColor.Color
+        oDistributionAnalysis.HighColor = RCPHighAreaColor.Color
         oDistributionAnalysis.ReferenceColor = RCPReferenceColor.Color
 
         ' Low colours take the first indexes and high colours are appended after them. For
@@ -213,25 +213,24 @@ Partial Public Class PowerPanels
                 aColors(aColors.GetUpperBound(0)) = aHighColors(i)
             Next
 
-            oDistributionAnalysis.ColorGradient = aColors
+            oDistributionAnalysis.RangeColors = aColors
         End If
 
         ' Clearing here lets a rebuild replace earlier ranges instead of adding to them.
         oDistributionAnalysis.Ranges.Clear()
 
         'Enumerate segments to get breakdown
-        If Not oDistributionAnalysis.Segments Is Nothing AndAlso oDistributionAnalysis.Segments.Length > 0 Then
+        If Not oDistributionAnalysis.RangeData Is Nothing AndAlso oDistributionAnalysis.RangeData.Length > 0 Then
             iColour = 0
             ' Each row of Segments becomes one range, coloured by its position. This relies on
             ' GetSegments returning no more rows than the number of low plus high segments.
-            For iSegment = oDistributionAnalysis.Segments.GetLowerBound(0) To oDistributionAnalysis.Segments.GetUpperBound(0)
+            For iSegment = oDistributionAnalysis.RangeData.GetLowerBound(0) To oDistributionAnalysis.RangeData.GetUpperBound(0)
                 oTarget = New DistributionRange
                 ' The first column is the lower bound and the last column is the upper bound. CDec
                 ' throws OverflowException for values outside the Decimal range.
-                oTarget.Minimum = CDec(oDistributionAnalysis.Segments(iSegment, oDistributionAnalysis.Segments.GetLowerBound(1)))
-                oTarget.Maximum = CDec(oDistributionAnalysis.Segments(iSegment, oDistributionAnalysis.Segments.GetUpperBound(1)))
-                oTarget.Color = oDistributionAnalysis.ColorGradient(iColour)
-                oTarget.Visible = True
+                oTarget.Low = CDec(oDistributionAnalysis.RangeData(iSegment, oDistributionAnalysis.RangeData.GetLowerBound(1)))
+                oTarget.High = CDec(oDistributionAnalysis.RangeData(iSegment, oDistributionAnalysis.RangeData.GetUpperBound(1)))
+                oTarget.BackColor = oDistributionAnalysis.RangeColors(iColour)
                 oTarget.IsSelected = False
                 oTarget.Cells.Clear()
                 oDistributionAnalysis.Ranges.Add(oTarget)

@@ -26,82 +26,6 @@ Partial Public Class PowerPanels
 
 #Region "Low Area Menus"
 
-    Private Sub PrepareLowAreaMenus()
-        ' Builds the group only once. A second call would otherwise add duplicate toolbars and
-        ' attach every handler again, so each click would run twice.
-        If RGLowArea.Items.Count > 0 Then Exit Sub
-
-        RTLowAreaSegments = New RibbonToolBar
-        RLLowAreaSegments = New RibbonLabel
-        RTGLowAreaSegments = New RibbonToggleGroup
-        RTBLowAreaSegments_5 = New RibbonToggleButton
-        RTBLowAreaSegments_10 = New RibbonToggleButton
-        RTBLowAreaSegments_15 = New RibbonToggleButton
-        RTBLowAreaSegments_20 = New RibbonToggleButton
-        RTBLowAreaSegments_25 = New RibbonToggleButton
-        RTLowAreaColor = New RibbonToolBar
-        RLLowAreaEndColor = New RibbonLabel
-        RCPLowAreaColor = New RibbonColorPicker
-
-        'Add Low Area Segments and Color Menus
-        RGLowArea.Items.Add(RTLowAreaSegments)
-        RGLowArea.Items.Add(RTLowAreaColor)
-        RGLowArea.ID = "RGLowArea"
-        RGLowArea.Image = My.Resources.LowArea
-
-        'Prepare Low Area Segments Buttons
-        RTLowAreaSegments.Items.Add(RLLowAreaSegments)
-        RTLowAreaSegments.Items.Add(New RibbonSeparator)
-        RTLowAreaSegments.Items.Add(RTGLowAreaSegments)
-        LOC.SetControlText(RTLowAreaSegments, "RTLASegments")
-        LOC.SetControlText(RLLowAreaSegments, "RLLowSegments")
-        RLLowAreaSegments.SmallImage = My.Resources.LowAreaSegments
-
-        RTGLowAreaSegments.Items.Add(RTBLowAreaSegments_5)
-        RTGLowAreaSegments.Items.Add(RTBLowAreaSegments_10)
-        RTGLowAreaSegments.Items.Add(RTBLowAreaSegments_15)
-        RTGLowAreaSegments.Items.Add(RTBLowAreaSegments_20)
-        RTGLowAreaSegments.Items.Add(RTBLowAreaSegments_25)
-        LOC.SetControlText(RTGLowAreaSegments, "RTGLASegments")
-
-        LOC.SetControlText(RTBLowAreaSegments_5, "RTBLASegments_5")
-        ' Count 5 starts pressed, matching the value the click handler falls back to.
-        RTBLowAreaSegments_5.Pressed = True
-        RTBLowAreaSegments_5.Description = "5"
-        LOC.SetControlText(RTBLowAreaSegments_10, "RTBLASegments_10")
-        RTBLowAreaSegments_10.Description = "10"
-        LOC.SetControlText(RTBLowAreaSegments_15, "RTBLASegments_15")
-        RTBLowAreaSegments_15.Description = "15"
-        LOC.SetControlText(RTBLowAreaSegments_20, "RTBLASegments_20")
-        RTBLowAreaSegments_20.Description = "20"
-        LOC.SetControlText(RTBLowAreaSegments_25, "RTBLASegments_25")
-        RTBLowAreaSegments_25.Description = "25"
-
-        'Prepare Low Area Color Buttons
-        RTLowAreaColor.Items.Add(RLLowAreaEndColor)
-        RTLowAreaColor.Items.Add(New RibbonSeparator)
-        RTLowAreaColor.Items.Add(RCPLowAreaColor)
-        LOC.SetControlText(RTLowAreaColor, "RTLAColor")
-        LOC.SetControlText(RLLowAreaEndColor, "RLLAEndColor")
-        RLLowAreaEndColor.SmallImage = My.Resources.LowAreaEndColor
-        RCPLowAreaColor.SmallImage = My.Resources.ColorPicker
-        RCPLowAreaColor.LargeImage = My.Resources.ColorPicker
-        LOC.SetControlText(RCPLowAreaColor, "RCPLAColor")
-        ' The picker starts from the colour schema, not from the current analysis, so the two may
-        ' differ until the user picks a colour.
-        RCPLowAreaColor.Color = Me.ColorSchema.LowAreaEndColor
-
-        ' All five buttons share one handler, which tells them apart by object identity, not by
-        ' text or Description.
-        AddHandler RTBLowAreaSegments_5.Click, AddressOf OnLowAreaSegments
-        AddHandler RTBLowAreaSegments_10.Click, AddressOf OnLowAreaSegments
-        AddHandler RTBLowAreaSegments_15.Click, AddressOf OnLowAreaSegments
-        AddHandler RTBLowAreaSegments_20.Click, AddressOf OnLowAreaSegments
-        AddHandler RTBLowAreaSegments_25.Click, AddressOf OnLowAreaSegments
-
-        AddHandler RCPLowAreaColor.SelectedColorChanged, AddressOf OnLowAreaColorChanged
-    End Sub
-
     Private Sub OnLowAreaSegments(MySender As Object, e As EventArgs)
         Dim SelectedSegments As Integer
         Dim FireEvent As Boolean
@@ -156,11 +80,11 @@ Partial Public Class PowerPanels
             If DistAnalysis Is Nothing Then Exit Sub
 
             'Exit if nothing is changed
-            If DistAnalysis.LowAreaSegments <> SelectedSegments Then
+            If DistAnalysis.LowSegments <> SelectedSegments Then
                 ' This runs only when the count differs from the analysis's current one, so
                 ' clicking the already active count neither updates nor commits.
-                Me.UpdateDistributionAnalysis()
-                Me.SegmentationControl_CommitChanges()
+                Me.InitialiseDistribution()
+                Me.RefreshDistributionAnalysis()
             End If
         End If
     End Sub
@@ -176,13 +100,13 @@ Partial Public Class PowerPanels
 
         DistAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
         If DistAnalysis Is Nothing Then Exit Sub
-        mrcMap = DistAnalysis.LowAreaEndColor
+        mrcMap = DistAnalysis.LowColor
         ' Color.Equals also compares name and known-colour state, so the same ARGB under a
         ' different name, such as Red against FromArgb(255, 0, 0), counts as a change.
         FireEvent = Not mrcMap.Equals(RCPLowAreaColor.Color)
         If FireEvent Then
-            Me.UpdateDistributionAnalysis()
-            Me.SegmentationControl_CommitChanges()
+            Me.InitialiseDistribution()
+            Me.RefreshDistributionAnalysis()
         End If
     End Sub
 #End Region

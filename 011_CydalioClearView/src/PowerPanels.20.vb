@@ -119,7 +119,7 @@ Partial Public Class PowerPanels
         RBParameters_60_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_60)
         RBParameters_80_Maximum.Pressed = (myBalanceValueType = BalanceValueTypeEnum.Max_80)
 
-        ' ApplyDistributionAnalysisParameters is called only when the chosen type differs from the
+        ' InitialiseDistribution is called only when the chosen type differs from the
         ' open analysis. Re-clicking the active toggle therefore triggers no refresh.
         If myChanged Then
             myDistributionAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
@@ -127,7 +127,7 @@ Partial Public Class PowerPanels
             If myDistributionAnalysis.BalanceValueType <> myBalanceValueType Then
                 ' Parameters are applied before the refresh, so the refresh draws with the new
                 ' settings.
-                ApplyDistributionAnalysisParameters()
+                InitialiseDistribution()
                 RefreshDistributionAnalysis()
             End If
         End If
@@ -152,7 +152,7 @@ Partial Public Class PowerPanels
         ' Color.Equals also compares the name. A named color and an unnamed color with the same
         ' ARGB value count as different here, so they still cause an apply and refresh.
         If Not myColor.Equals(RCPReferenceColor.Color) Then
-            ApplyDistributionAnalysisParameters()
+            InitialiseDistribution()
             RefreshDistributionAnalysis()
         End If
     End Sub
@@ -168,23 +168,6 @@ Partial Public Class PowerPanels
 
 #Region " PowerPanels internal variables / properties "
 #End Region
-
-    ''' <summary>
-    ''' Writes the ribbon's distribution parameters into the open analysis: the balance value of
-    ''' the pressed parameter button and the reference, low and high area colours.
-    ''' </summary>
-    Private Sub ApplyDistributionAnalysisParameters()
-        Dim myDistributionAnalysis As IDistributionAnalysis = CType(Me.DistributionAnalysis, IDistributionAnalysis)
-        If myDistributionAnalysis Is Nothing Then Return
-        Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
-        Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
-        For i As Integer = 0 To myButtons.Length - 1
-            If myButtons(i).Pressed Then myDistributionAnalysis.BalanceValueType = myTypes(i)
-        Next
-        myDistributionAnalysis.ReferenceColor = RCPReferenceColor.Color
-        myDistributionAnalysis.LowColor = RCPLowAreaColor.Color
-        myDistributionAnalysis.HighColor = RCPHighAreaColor.Color
-    End Sub
 
     ''' <summary>
     ''' Runs the open analysis again on the pivot table (OnDistributionRun).
@@ -215,21 +198,29 @@ Partial Public Class PowerPanels
     End Function
 
     ''' <summary>
-    ''' Shows an analysis on the ribbon: its balance value button pressed and its reference, low
-    ''' and high area colours. A new analysis takes the parameters the ribbon shows instead.
+    ''' Shows an analysis on the ribbon: its balance value button and low and high segment buttons
+    ''' pressed and its reference, low and high area colours (a new analysis takes the parameters
+    ''' the ribbon shows instead); then its ranges are built from the ribbon (InitialiseDistribution).
     ''' </summary>
     Private Sub SetDistributionAnalysis(ByVal MyDistributionAnalysis As IDistributionAnalysis, ByVal MyIsNew As Boolean)
-        If MyIsNew Then
-            Me.ApplyDistributionAnalysisParameters()
-            Return
+        If Not MyIsNew Then
+            mvarFirstPass = True
+            Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
+            Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
+            For i As Integer = 0 To myButtons.Length - 1
+                myButtons(i).Pressed = (myTypes(i) = MyDistributionAnalysis.BalanceValueType)
+            Next
+            Dim myLowButtons As RibbonToggleButton() = {RTBLowAreaSegments_5, RTBLowAreaSegments_10, RTBLowAreaSegments_15, RTBLowAreaSegments_20, RTBLowAreaSegments_25}
+            Dim myHighButtons As RibbonToggleButton() = {RTBHighAreaSegments_5, RTBHighAreaSegments_10, RTBHighAreaSegments_15, RTBHighAreaSegments_20, RTBHighAreaSegments_25}
+            For i As Integer = 0 To myLowButtons.Length - 1
+                myLowButtons(i).Pressed = (MyDistributionAnalysis.LowSegments = 5 * (i + 1))
+                myHighButtons(i).Pressed = (MyDistributionAnalysis.HighSegments = 5 * (i + 1))
+            Next
+            RCPReferenceColor.Color = MyDistributionAnalysis.ReferenceColor
+            RCPLowAreaColor.Color = MyDistributionAnalysis.LowColor
+            RCPHighAreaColor.Color = MyDistributionAnalysis.HighColor
+            mvarFirstPass = False
         End If
-        Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
-        Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
-        For i As Integer = 0 To myButtons.Length - 1
-            myButtons(i).Pressed = (myTypes(i) = MyDistributionAnalysis.BalanceValueType)
-        Next
-        RCPReferenceColor.Color = MyDistributionAnalysis.ReferenceColor
-        RCPLowAreaColor.Color = MyDistributionAnalysis.LowColor
-        RCPHighAreaColor.Color = MyDistributionAnalysis.HighColor
+        Me.InitialiseDistribution()
     End Sub
 End Class

@@ -1,0 +1,113 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The main window's Distribution Analysis tab (PrepareDistibutionMenus, PrepareLowAreaMenus and PrepareHighAreaMenus, from
+''' the window's constructor): its measure button picks the report's measure in the measure dialog, Run colours that
+''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
+''' into that many ranges and colours the cells again.
+''' </summary>
+Public Class DistributionRibbonTests
+    Inherits SampleWindowTests
+
+    <Fact>
+    Public Sub RunColoursTheMeasuresCellsByTheirRangesAndTheLowAreaCountSplitsTheLowArea()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems()
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
+        Assert.Equal("Quantity", MyAnalysis.Caption)
+        Assert.Equal(10, MyAnalysis.Ranges.Count)
+
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+
+        Me.AssertEachCellHasTheColourOfItsRange(MyTable, MyAnalysis)
+
+        MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_10").PerformClick()
+
+        Assert.Equal(10, MyAnalysis.LowSegments)
+        Assert.Equal(15, MyAnalysis.Ranges.Count)
+        Assert.True(CType(MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_10"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
+        Assert.False(CType(MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_5"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
+        Me.AssertEachCellHasTheColourOfItsRange(MyTable, MyAnalysis)
+    End Sub
+
+    Private Function ExecuteMonthlyQuantities() As Cydalio.Win.OLAP.PivotTable
+        Dim MySource As DataSource = SampleSource()
+        Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Date].[Calendar].[Month].MEMBERS} ON ROWS FROM [Sales]")
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyData, "PowerPanel 1")
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        For i As Integer = 1 To 200
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+        Return mvarWindow.PivotTable
+    End Function
+
+    ''' <summary>The items of the Distribution Analysis tab's groups, those inside tool bars and toggle groups too.</summary>
+    Private Function DistributionTabItems() As List(Of C1.Win.C1Ribbon.RibbonItem)
+        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
+        Dim MyTab As C1.Win.C1Ribbon.RibbonTab = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis")
+        Dim MyItems As New List(Of C1.Win.C1Ribbon.RibbonItem)
+        Dim MyPending As New Queue(Of C1.Win.C1Ribbon.RibbonItem)(MyTab.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)()))
+        While MyPending.Count > 0
+            Dim MyItem As C1.Win.C1Ribbon.RibbonItem = MyPending.Dequeue()
+            MyItems.Add(MyItem)
+            If TypeOf MyItem Is C1.Win.C1Ribbon.RibbonItemContainer Then
+                For Each MyChild As C1.Win.C1Ribbon.RibbonItem In CType(MyItem, C1.Win.C1Ribbon.RibbonItemContainer).Items
+                    MyPending.Enqueue(MyChild)
+                Next
+            End If
+        End While
+        Return MyItems
+    End Function
+
+    ''' <summary>Clicks the measure button and, in the measure dialog it opens, double-clicks the listed measure.</summary>
+    Private Sub ChooseTheMeasureInItsDialog(ByVal MyButton As C1.Win.C1Ribbon.RibbonItem)
+        Dim MyTicks As Integer = 0
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     MyTicks += 1
+                                     Dim MyDialog As DialogSelectPivotMeasure = Application.OpenForms.OfType(Of DialogSelectPivotMeasure)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     Dim MyList As ListView = FindAll(Of ListView)(MyDialog).Single()
+                                     If MyList.Items.Count > 0 Then
+                                         Dim MyBounds As Drawing.Rectangle = MyList.Items(0).Bounds
+                                         Dim MyClick As New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + MyBounds.Width \ 2, MyBounds.Y + MyBounds.Height \ 2, 0)
+                                         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyList, New Object() {MyClick})
+                                         GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyList, New Object() {MyClick})
+                                     End If
+                                     MyDialog.Hide()
+                                 End Sub
+        MyTimer.Start()
+        MyButton.PerformClick()
+        MyTimer.Dispose()
+    End Sub
+
+    ''' <summary>Each value of the table's data column lies in one range of the analysis and its cell has that range's colour.</summary>
+    Private Sub AssertEachCellHasTheColourOfItsRange(ByVal MyTable As Cydalio.Win.OLAP.PivotTable, ByVal MyAnalysis As IDistributionAnalysis)
+        Dim MyColumn As Integer = MyTable.Cols.Fixed
+        Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
+        Assert.True(MyRows.Length > 10)
+        For Each MyRow As Integer In MyRows
+            Dim MyValue As Double = CDbl(MyTable.GetCellValue(MyRow, MyColumn))
+            Dim MyRange As IDistributionRange = MyAnalysis.Ranges.First(Function(r) MyValue >= CDbl(r.Low) AndAlso MyValue <= CDbl(r.High))
+            Assert.Equal(MyRange.BackColor.ToArgb(), MyTable.GetCellStyle(MyRow, MyColumn).BackColor.ToArgb())
+        Next
+    End Sub
+
+End Class
