@@ -21,6 +21,25 @@ Partial Public Class DialogDesignRankAnalysis
         Me.UpdateData()
     End Sub
 
+    ''' <summary>
+    ''' Opens the designer on the rank analysis it was made with (New with an RSData): the cube browsers and the data lists
+    ''' are placed, each list holding the analysis's chosen objects, checked.
+    ''' </summary>
+    Public Sub Initialise()
+        OnPropertiesApplied()
+        AddObjects(Me.RowData, mvarRSData.RowData)
+        AddObjects(Me.StartMemberData, mvarRSData.StartMemberData)
+        AddObjects(Me.EndMemberData, mvarRSData.EndMemberData)
+        AddObjects(Me.MeasureData, mvarRSData.MeasureData)
+        AddObjects(Me.FilterData, mvarRSData.FilterData)
+    End Sub
+
+    Private Shared Sub AddObjects(ByVal MyData As DataRankAnalysis, ByVal MyObjects As ParserObjects)
+        For Each MyObject As ParserObject In MyObjects
+            MyData.AddItem(MyObject.ServerObject)
+        Next
+    End Sub
+
     ' A data list fills its panel and takes the cube objects dropped on it (its Tag names the kind it holds).
     Private Shared Sub PlaceData(ByVal MyPanel As Cydalio.Win.Controls.SmartPanel, ByVal MyData As DataRankAnalysis, ByVal MyKind As Type)
         MyData.Dock = DockStyle.Fill

@@ -1,15 +1,19 @@
 Imports C1.Win.C1Ribbon
 Imports Cydalio.Win.OLAP
 
-' The rank trend tab's menus through the names the main window holds. The first commit's InitialiseRankTrendMenus and
-' OnShowDesigner (PowerPanels.RankTrendTable.2.vb) and OnRankTrendMenuClick (PowerPanels.83.vb) rest on another ribbon
-' and rank data design and stay out of the build (README).
+' The rank trend tab's menus through the names the main window holds. The first commit's InitialiseRankTrendMenus
+' (PowerPanels.RankTrendTable.2.Other.vb) and OnRankTrendMenuClick (PowerPanels.83.vb) rest on another ribbon and rank
+' data design and stay out of the build (README).
 Partial Public Class PowerPanels
+
+    ' The group of the rank analysis's objects, each button opening its designer (OnShowDesigner).
+    Private RGRankTrendDesign As RibbonGroup
 
     ''' <summary>
     ''' Builds the rank trend tab's Show group (statistics; its launcher opens the rank trend explorer) and Sparklines
     ''' group (rank and data behaviour and trend) once, each item handled by OnRankTrendMenuClick, and sets their check
-    ''' boxes from the table's options.
+    ''' boxes from the table's options; then a button for each object of the table's rank analysis (rows, start and end
+    ''' periods, measure, filters), its caption cut to 20 characters, opens the designer on it (OnShowDesigner).
     ''' </summary>
     Private Sub InitialiseRankTrendMenus(ByVal MySender As RankTrendTable)
         If RGRankTrendShow Is Nothing Then
@@ -34,6 +38,18 @@ Partial Public Class PowerPanels
         RTBShowRankTrendRankTrend.Checked = MySender.ShowRankTrend
         RTBShowRankTrendDataBehaviour.Checked = MySender.ShowDataBehaviour
         RTBShowRankTrendDataTrend.Checked = MySender.ShowDataTrend
+        If MySender.RSData Is Nothing Then Exit Sub
+        If RGRankTrendDesign Is Nothing Then
+            RGRankTrendDesign = New RibbonGroup With {.Name = "RGRankTrendDesign", .Text = "Rank Analysis"}
+            RTRankTrend.Groups.Add(RGRankTrendDesign)
+        End If
+        RGRankTrendDesign.Items.Clear()
+        For Each MyObject As Cydalio.OlapParser.ParserObject In MySender.RSData.RowData.Concat(MySender.RSData.StartMemberData).Concat(MySender.RSData.EndMemberData).Concat(MySender.RSData.MeasureData).Concat(MySender.RSData.FilterData)
+            Dim MyCaption As String = If(MyObject.Caption, "")
+            Dim MyButton As New RibbonButton(If(MyCaption.Length > 20, MyCaption.Substring(0, 20) & "...", MyCaption))
+            AddHandler MyButton.Click, AddressOf Me.OnShowDesigner
+            RGRankTrendDesign.Items.Add(MyButton)
+        Next
     End Sub
 
     ''' <summary>

@@ -8,14 +8,15 @@ Imports Xunit
 
 ''' <summary>
 ''' The main window's rank trend menus (InitialiseRankTrendMenus, from InitialiseRibbon with the current rank trend table):
-''' a rank analysis over the sample cube opens in the window as the Solutions explorer's CreateRankAnalysis runs it, and
-''' the Show group's Statistics check box shows the table's rank statistics columns.
+''' a rank analysis over the sample cube opens in the window as the Solutions explorer's CreateRankAnalysis runs it, the
+''' Show group's Statistics check box shows the table's rank statistics columns, and the buttons of the analysis's objects
+''' open its designer (OnShowDesigner).
 ''' </summary>
 Public Class RankTrendRibbonTests
     Inherits SampleWindowTests
 
-    <Fact>
-    Public Sub TheStatisticsCheckBoxShowsTheRankStatisticsOfTheAnalysis()
+    ''' <summary>The product categories ranked by their sales in each quarter of 2023, run as the Solutions explorer's CreateRankAnalysis runs it.</summary>
+    Private Function OpenRankAnalysis() As Cydalio.Win.OLAP.RankTrendTable
         Dim MySource As DataSource = SampleSource()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
         Dim MyData As New RSData(MySource)
@@ -33,16 +34,29 @@ Public Class RankTrendRibbonTests
         MySheets.Add(MySheet)
         mvarWindow.Show()
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
+        Wait()
+        Return mvarWindow.RankTrendTable
+    End Function
+
+    Private Shared Sub Wait()
         For i As Integer = 1 To 200
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Next
-        Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = mvarWindow.RankTrendTable
+    End Sub
+
+    Private Function RankTrendGroup(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonGroup
+        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
+        Return MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTRankTrend").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().Single(Function(g) g.Name = MyName)
+    End Function
+
+    <Fact>
+    Public Sub TheStatisticsCheckBoxShowsTheRankStatisticsOfTheAnalysis()
+        Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = OpenRankAnalysis()
         Dim MyStatistics As Integer() = Enumerable.Range(0, MyTable.Cols.Count).Where(Function(c) CStr(MyTable(0, c)) = "MaxRank" OrElse CStr(MyTable(0, c)) = "AverageRank").ToArray()
         Assert.Equal(2, MyStatistics.Length)
         Assert.False(MyStatistics.Any(Function(c) MyTable.Cols(c).Visible))
-        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
-        Dim MyStatisticsBox As C1.Win.C1Ribbon.RibbonCheckBox = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTRankTrend").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().Single(Function(g) g.Name = "RGRankTrendShow").Items.OfType(Of C1.Win.C1Ribbon.RibbonCheckBox)().Single(Function(i) i.Name = "RTBShowRankTrendStatistics")
+        Dim MyStatisticsBox As C1.Win.C1Ribbon.RibbonCheckBox = RankTrendGroup("RGRankTrendShow").Items.OfType(Of C1.Win.C1Ribbon.RibbonCheckBox)().Single(Function(i) i.Name = "RTBShowRankTrendStatistics")
         Assert.False(MyStatisticsBox.Checked)
 
         MyStatisticsBox.Checked = True
@@ -50,6 +64,40 @@ Public Class RankTrendRibbonTests
 
         Assert.True(MyTable.ShowStatistics)
         Assert.True(MyStatistics.All(Function(c) MyTable.Cols(c).Visible))
+    End Sub
+
+
+    ''' <summary>
+    ''' A button of the analysis's objects opens the rank analysis designer on the table's analysis, its lists holding the
+    ''' chosen objects; taking another measure there and accepting runs the table again on it.
+    ''' </summary>
+    <Fact>
+    Public Sub AnObjectButtonOpensTheDesignerAndTheTableRunsAgainOnItsChanges()
+        Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = OpenRankAnalysis()
+        Dim MyButtons As C1.Win.C1Ribbon.RibbonButton() = RankTrendGroup("RGRankTrendDesign").Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().ToArray()
+        Assert.Equal({"Category", "Q1 2023", "Q4 2023", "Sales Amount"}, MyButtons.Select(Function(b) b.Text).ToArray())
+        Dim MyMeasures As String() = Nothing
+        Dim MyTimer As New Timer() With {.Interval = 50}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As DialogDesignRankAnalysis = Application.OpenForms.OfType(Of DialogDesignRankAnalysis)().FirstOrDefault()
+                                     If MyDialog Is Nothing Then Exit Sub
+                                     MyTimer.Stop()
+                                     Dim MyList As ListView = FindAll(Of ListView)(MyDialog).Single(Function(l) CStr(l.Tag) = GetType(Cydalio.Connectors.Olap.Measure).FullName)
+                                     MyMeasures = MyList.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                                     MyList.Items(0).Checked = False
+                                     MyList.Items.Add(New ListViewItem("Quantity") With {.Tag = MyTable.Cube.Measures("[Measures].[Quantity]"), .Checked = True})
+                                     Dim MyStatusBar As C1.Win.C1Ribbon.C1StatusBar = FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(MyDialog).Single()
+                                     MyStatusBar.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = "ButtonOK").PerformClick()
+                                 End Sub
+        MyTimer.Start()
+
+        MyButtons(3).PerformClick()
+        Wait()
+
+        MyTimer.Dispose()
+        Assert.Equal({"Sales Amount"}, MyMeasures)
+        Assert.Equal("Quantity", MyTable.RSData.Measure.Caption)
+        Assert.Equal("Quantity", CStr(MyTable(0, 0)))
     End Sub
 
 End Class
