@@ -147,7 +147,8 @@ Partial Public Class AdomdPivotTable
     ''' each member of a row tuple (the row headers), the
     ''' row levels' names in the corner, and each cell's formatted value where its row and column
     ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data;
-    ''' the measures' exceptions then highlight their cells (as the left-out grid layout did).
+    ''' header and data cells are drawn with the table's named styles (PrepareTableStyles), which the
+    ''' table styles restyle; the measures' exceptions then highlight their cells (as the left-out grid layout did).
     ''' </summary>
     Private Sub DisplayCellSet()
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
@@ -169,11 +170,13 @@ Partial Public Class AdomdPivotTable
             Me.Cols.Fixed = MyHeaderColumns
             mvarStartRow = MyHeaderRows
             mvarStartColumn = MyHeaderColumns
+            Me.PrepareTableStyles()
             For MyColumn As Integer = 0 To MyColumnCount - 1
                 Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyColumnAxis.Positions(MyColumn).Members
                 For MyLevel As Integer = 0 To MyMembers.Count - 1
                     Me(MyLevel, MyHeaderColumns + MyColumn) = MyMembers(MyLevel).Caption
                     Me.SetUserData(MyLevel, MyHeaderColumns + MyColumn, MyMembers(MyLevel))
+                    Me.SetCellStyle(MyLevel, MyHeaderColumns + MyColumn, Me.Styles("FixedColumnHeaderStyle"))
                 Next
             Next
             For MyRow As Integer = 0 To If(MyRowAxis Is Nothing, 0, MyRowCount) - 1
@@ -181,6 +184,7 @@ Partial Public Class AdomdPivotTable
                 For MyLevel As Integer = 0 To MyMembers.Count - 1
                     Me(MyHeaderRows + MyRow, MyLevel) = MyMembers(MyLevel).Caption
                     Me.SetUserData(MyHeaderRows + MyRow, MyLevel, MyMembers(MyLevel))
+                    Me.SetCellStyle(MyHeaderRows + MyRow, MyLevel, Me.Styles("FixedRowHeaderStyle"))
                     If MyRow = 0 AndAlso MyHeaderRows > 0 Then Me(MyHeaderRows - 1, MyLevel) = MyMembers(MyLevel).ParentLevel.Caption
                 Next
             Next
@@ -189,6 +193,7 @@ Partial Public Class AdomdPivotTable
                     Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumn, MyRow)
                     Me(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn) = If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue)
                     Me.SetUserData(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, MyCell)
+                    Me.SetCellStyle(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, Me.Styles("DataStyle"))
                 Next
             Next
             Me.DisplayExceptions()

@@ -36,6 +36,70 @@ Partial Public Class PowerPanels
     Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents
     Implements Cydalio.Win.OLAP.ISQLTableEvents
 
+    Private Sub OnSelectedPivotStyle(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Dim strPivotStyle, strSelectedPivotStyle As String
+        Dim pvObj As Cydalio.Win.OLAP.IPivotTableStyle
+        Dim oneStyle As CellStyle
+        Dim galleryItem As RibbonButton
+
+        pvObj = Me.IPivotTableStyle
+
+        If pvObj Is Nothing Then
+            Exit Sub
+        End If
+
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        ' The exact type is compared, so a subclass of RibbonButton is ignored, not just other
+        ' senders.
+        If MySender.GetType IsNot GetType(RibbonButton) Then
+            Exit Sub
+        End If
+
+        galleryItem = CType(MySender, RibbonButton)
+
+        If galleryItem.Tag Is Nothing Then
+            Exit Sub
+        End If
+
+        oneStyle = pvObj.GetSelectedStyle(galleryItem.Tag)
+
+        strPivotStyle = String.Empty
+
+        If oneStyle IsNot Nothing Then
+            Me.RSBPivotStyle.Tag = galleryItem.Tag
+            strPivotStyle = pvObj.GetSelectedStyleName(galleryItem.Tag)
+        Else
+            ' The tag gave no style, so fall back to style 0. The label's Tag records the style
+            ' actually applied, and SelectedStyle reads it back later.
+            Me.RSBPivotStyle.Tag = CType(0, PivotTableStyles)
+            oneStyle = pvObj.GetSelectedStyle(Me.RSBPivotStyle.Tag)
+            strPivotStyle = pvObj.GetSelectedStyleName(Me.RSBPivotStyle.Tag)
+        End If
+
+        ' The label keeps "(none)" when the name is empty or even the fallback style is Nothing.
+        Me.RSBPivotStyle.Text = "(none)"
+
+        If oneStyle IsNot Nothing Then
+
+            If Not String.IsNullOrEmpty(strPivotStyle) Then
+                strSelectedPivotStyle = strPivotStyle
+
+                ' Names over 20 characters become the first 20 plus "...". For example, a
+                ' 25-character name shows as 23 characters.
+                If strSelectedPivotStyle.Length() > 20 Then
+                    Me.RSBPivotStyle.Text = strSelectedPivotStyle.Substring(0, Math.Min(20, strSelectedPivotStyle.Length())) & "..."
+                Else
+                    Me.RSBPivotStyle.Text = strPivotStyle
+                End If
+            End If
+
+            ' The style is applied whenever one was found, even if its name is empty.
+            ResetStyle(oneStyle)
+        End If
+    End Sub
 
     ''' <summary>
     ''' The control is checked before the table. CType throws if the active object does not
@@ -53,6 +117,17 @@ Partial Public Class PowerPanels
         End Get
     End Property
 
+    Public ReadOnly Property IPivotStyle() As Cydalio.Olap.Data.IPivotStyle
+        Get
+            If Me.ActivePivotTableControl IsNot Nothing Then
+                Return CType(Me.ActivePivotTableControl, Cydalio.Olap.Data.IPivotStyle)
+            ElseIf Me.PivotTable IsNot Nothing Then
+                Return CType(Me.PivotTable, Cydalio.Olap.Data.IPivotStyle)
+            Else
+                Return Nothing
+            End If
+        End Get
+    End Property
 
     ''' <summary>
     ''' Returns Nothing until a style has been picked or when no pivot is active. It reads the style
@@ -64,7 +139,7 @@ Partial Public Class PowerPanels
             Dim oStyle As C1.Win.C1FlexGrid.CellStyle
             Dim bPivotTable As Boolean
 
-            If Me.lblPivotStyle.Tag Is Nothing Then
+            If Me.RSBPivotStyle.Tag Is Nothing Then
                 Return Nothing
             End If
 
@@ -72,7 +147,7 @@ Partial Public Class PowerPanels
             bPivotTable = pvObj IsNot Nothing
 
             If bPivotTable Then
-                oStyle = pvObj.GetSelectedStyle(Me.lblPivotStyle.Tag)
+                oStyle = pvObj.GetSelectedStyle(Me.RSBPivotStyle.Tag)
 
                 Return oStyle
             Else

@@ -103,4 +103,109 @@ Partial Public Class PowerPanels
     End Sub
 
 
+    ''' <summary>
+    ''' Handles the ten style gallery items and the save and load buttons; any other sender does
+    ''' nothing.
+    ''' </summary>
+    Private Sub OnRGTTableStyle(MySender As Object, e As EventArgs)
+
+        Dim MyPivotTableStyle As IPivotTableStyle
+        Dim MyOverwrite As Boolean
+        Dim MyDescription As String
+        Dim MyPivotStyle As IPivotStyle
+        Dim StyleName As String
+        Dim MySolutionPivotStyle As SolutionPivotStyle
+
+        If MySender Is Nothing Then
+            Return
+        End If
+
+        ' Save and load also stop here when there is no table style, even though save reads
+        ' IPivotStyle instead.
+        MyPivotTableStyle = Me.IPivotTableStyle
+        If MyPivotTableStyle Is Nothing Then
+            Return
+        End If
+
+        Select Case True
+            Case MySender Is RGT_TableStyle1
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style1)
+            Case MySender Is RGT_TableStyle2
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style2)
+            Case MySender Is RGT_TableStyle3
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style3)
+            Case MySender Is RGT_TableStyle4
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style4)
+            Case MySender Is RGT_TableStyle5
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style5)
+            Case MySender Is RGT_TableStyle6
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style6)
+            Case MySender Is RGT_TableStyle7
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style7)
+            Case MySender Is RGT_TableStyle8
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style8)
+            Case MySender Is RGT_TableStyle9
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style9)
+            Case MySender Is RGT_TableStyle10
+                MyPivotTableStyle.SetSelectedStyle(PivotTableDefaultStyles.Style10)
+            Case MySender Is RBTableStyleSave
+                StyleName = ""
+                MyDescription = ""
+                MyOverwrite = False
+
+                ' Checked before the dialog opens, so no dialog appears when there is no style to
+                ' save.
+                MyPivotStyle = Me.IPivotStyle
+                If MyPivotStyle Is Nothing Then
+                    Return
+                End If
+
+                ' The dialog's values are copied out inside the Using block, before it is
+                ' disposed.
+                Using SavePivotStyle As New DialogSavePivotStyle(Me)
+                    SavePivotStyle.ShowDialog(Me)
+                    If SavePivotStyle.DialogOk Then
+                        StyleName = SavePivotStyle.ItemName
+                        MyOverwrite = SavePivotStyle.AllowOverwrite
+                        MyDescription = SavePivotStyle.ItemDescription
+                    End If
+                End Using
+
+                ' An empty name covers both a cancelled dialog and a blank entry; nothing is
+                ' saved.
+                If String.IsNullOrEmpty(StyleName) Then
+                    Return
+                End If
+
+                ' When overwrite is chosen, any stored style with this name is deleted before the
+                ' new one is saved.
+                If MyOverwrite Then
+                    SolutionClient.UnRegisterPivotStyle(StyleName)
+                End If
+
+                SolutionClient.RegisterPivotStyle(StyleName, MyPivotStyle.PivotStyles, MyDescription)
+
+            Case MySender Is RBTableStyleLoad
+                MySolutionPivotStyle = Nothing
+
+                Using MyDialogLoadPivotStyle As New DialogLoadPivotStyle(Me)
+                    MyDialogLoadPivotStyle.Initialise()
+                    MyDialogLoadPivotStyle.ShowDialog(Me)
+                    If MyDialogLoadPivotStyle.DialogOk Then
+                        MySolutionPivotStyle = MyDialogLoadPivotStyle.SolutionPivotStyle
+                    End If
+                End Using
+
+                ' Nothing is selected when the dialog is cancelled, leaving the current style
+                ' unchanged.
+                If MySolutionPivotStyle Is Nothing Then
+                    Return
+                End If
+
+                MyPivotTableStyle.SetSelectedStyle(MySolutionPivotStyle)
+
+        End Select
+
+    End Sub
+
 End Class

@@ -269,6 +269,8 @@ Partial Public Class PowerPanels
         Me.PrepareLowAreaMenus()
         Me.PrepareHighAreaMenus()
         Me.PrepareDistibutionMenus(False)
+        Me.PrepareBorderStyles()
+        Me.PreparePivotTableStyleMenus()
 
         mvarCmdArgs = MyCmdArgs
 

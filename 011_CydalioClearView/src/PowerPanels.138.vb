@@ -191,6 +191,7 @@ Partial Public Class PowerPanels
         Dim MyHasDocument As Boolean = Me.CurrentDocument IsNot Nothing
         Dim MyHasTable As Boolean = Me.PivotTable IsNot Nothing
         Me.RCTTable.Visible = MyHasTable
+        Me.PreparePivotTableStyleMenus()
         Me.RCTFilters.Visible = MyHasTable
         Me.RCTSnapshot.Visible = MyHasTable
         Me.RCTSparkline.Visible = MyHasTable

@@ -26,11 +26,6 @@ Partial Public Class PowerPanels
     End Sub
 
     ''' <summary>
-    ''' The picked pivot table style: its key in Tag, its name in Text (set by the style gallery).
-    ''' </summary>
-    Private ReadOnly lblPivotStyle As New C1.Win.C1Ribbon.RibbonLabel("(none)")
-
-    ''' <summary>
     ''' The current panel's content control when it takes pivot table styles, else Nothing.
     ''' </summary>
     Private ReadOnly Property ActivePivotTableControl As Object

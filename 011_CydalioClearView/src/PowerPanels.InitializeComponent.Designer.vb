@@ -1528,7 +1528,6 @@ Partial Class PowerPanels
         '
         'RGTableStyles
         '
-        Me.RGTableStyles.Items.Add(Me.RSBPivotStyle)
         Me.RGTableStyles.Name = "RGTableStyles"
         Me.RGTableStyles.Text = "Table Styles"
         '

@@ -233,13 +233,24 @@ Public Enum PivotTableStyles
     Style_FixedColumn = Style_DataGraph + 20
     Style_FixedColumnHeader = Style_DataGraph + 21
     Style_FixedColumnHeaderParent = Style_DataGraph + 22
-    Excel = Style_DataGraph + 23
-    Excel_Bold = Style_DataGraph + 24
-    HTML = Style_DataGraph + 25
-    HTML_Bold = Style_DataGraph + 26
-    XML = Style_DataGraph + 27
-    Report = Style_DataGraph + 28
+    Excel = Style_RowAxis
+    Excel_Bold = Style_RowAxisTotal
+    HTML = Style_ColumnAxis
+    HTML_Bold = Style_ColumnAxisTotal
+    XML = Style_DataCells
+    Report = Style_DataSum
     Report_Bold = Style_DataGraph + 29
+    AxisRow = Style_FixedRowHeader
+    AxisColumn = Style_FixedColumnHeader
+    DataCell = Style_Data
+    AxisRowTotal = Style_FixedRowHeaderParent
+    AxisColumnTotal = Style_FixedColumnHeaderParent
+    DataCellRowTotal = Style_DataParentRow
+    DataCellColumnTotal = Style_DataParentColumn
+    RankDataTrend = Style_DataTrend
+    RankDataActual = Style_DataActual
+    RankDataGraph = Style_DataGraph
+    None = Style_RowAxis
 End Enum
 
 ''' <summary>
