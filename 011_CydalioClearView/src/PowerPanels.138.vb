@@ -197,6 +197,7 @@ Partial Public Class PowerPanels
         Me.RCTSparkline.Visible = MyHasTable
         Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
         Me.RCTAnalysis.Visible = Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
+        Me.RTRankTrend.Visible = Me.RankTrendTable IsNot Nothing
         If Me.RankTrendTable IsNot Nothing Then Me.InitialiseRankTrendMenus(Me.RankTrendTable)
         Me.RBSave.Enabled = MyHasDocument
         Me.RBSaveAs.Enabled = MyHasDocument

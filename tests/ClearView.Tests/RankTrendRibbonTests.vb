@@ -45,9 +45,13 @@ Public Class RankTrendRibbonTests
         Next
     End Sub
 
-    Private Function RankTrendGroup(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonGroup
+    Private Function RankTrendTab() As C1.Win.C1Ribbon.RibbonTab
         Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
-        Return MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTRankTrend").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().Single(Function(g) g.Name = MyName)
+        Return MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTRankTrend")
+    End Function
+
+    Private Function RankTrendGroup(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonGroup
+        Return RankTrendTab().Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().Single(Function(g) g.Name = MyName)
     End Function
 
     <Fact>
@@ -56,6 +60,7 @@ Public Class RankTrendRibbonTests
         Dim MyStatistics As Integer() = Enumerable.Range(0, MyTable.Cols.Count).Where(Function(c) CStr(MyTable(0, c)) = "MaxRank" OrElse CStr(MyTable(0, c)) = "AverageRank").ToArray()
         Assert.Equal(2, MyStatistics.Length)
         Assert.False(MyStatistics.Any(Function(c) MyTable.Cols(c).Visible))
+        Assert.True(RankTrendTab().Visible)
         Dim MyStatisticsBox As C1.Win.C1Ribbon.RibbonCheckBox = RankTrendGroup("RGRankTrendShow").Items.OfType(Of C1.Win.C1Ribbon.RibbonCheckBox)().Single(Function(i) i.Name = "RTBShowRankTrendStatistics")
         Assert.False(MyStatisticsBox.Checked)
 
