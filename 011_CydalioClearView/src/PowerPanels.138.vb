@@ -182,7 +182,9 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' The ribbon follows the active document: the table, chart and analysis tabs show while
-    ''' their object is current, and the save, print and close commands need a document.
+    ''' their object is current (the analysis tabs also with a pivot table, whose measures an
+    ''' exception or distribution analysis starts from), and the save, print and close commands
+    ''' need a document.
     ''' PowerPanels.124 holds the ribbon update of another designer's tabs and stays out of the
     ''' build (README).
     ''' </summary>
@@ -196,7 +198,7 @@ Partial Public Class PowerPanels
         Me.RCTSnapshot.Visible = MyHasTable
         Me.RCTSparkline.Visible = MyHasTable
         Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
-        Me.RCTAnalysis.Visible = Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
+        Me.RCTAnalysis.Visible = MyHasTable OrElse Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
         Me.RTRankTrend.Visible = Me.RankTrendTable IsNot Nothing
         If Me.RankTrendTable IsNot Nothing Then Me.InitialiseRankTrendMenus(Me.RankTrendTable)
         Me.RBSave.Enabled = MyHasDocument

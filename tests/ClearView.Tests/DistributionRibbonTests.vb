@@ -8,7 +8,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The main window's Distribution Analysis tab (PrepareDistibutionMenus, PrepareLowAreaMenus and PrepareHighAreaMenus, from
-''' the window's constructor): its measure button picks the report's measure in the measure dialog, Run colours that
+''' the window's constructor), shown with the report's pivot table: its measure button picks the report's measure in the measure dialog, Run colours that
 ''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
 ''' into that many ranges and colours the cells again.
 ''' </summary>
@@ -18,7 +18,10 @@ Public Class DistributionRibbonTests
     <Fact>
     Public Sub RunColoursTheMeasuresCellsByTheirRangesAndTheLowAreaCountSplitsTheLowArea()
         Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.ExecuteMonthlyQuantities()
-        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems()
+        Dim MyTab As C1.Win.C1Ribbon.RibbonTab = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis")
+        mvarWindow.InitialiseRibbon()
+        Assert.True(MyTab.Visible)
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(MyTab)
         Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
         Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
         Assert.Equal("Quantity", MyAnalysis.Caption)
@@ -58,9 +61,7 @@ Public Class DistributionRibbonTests
     End Function
 
     ''' <summary>The items of the Distribution Analysis tab's groups, those inside tool bars and toggle groups too.</summary>
-    Private Function DistributionTabItems() As List(Of C1.Win.C1Ribbon.RibbonItem)
-        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
-        Dim MyTab As C1.Win.C1Ribbon.RibbonTab = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis")
+    Private Function DistributionTabItems(ByVal MyTab As C1.Win.C1Ribbon.RibbonTab) As List(Of C1.Win.C1Ribbon.RibbonItem)
         Dim MyItems As New List(Of C1.Win.C1Ribbon.RibbonItem)
         Dim MyPending As New Queue(Of C1.Win.C1Ribbon.RibbonItem)(MyTab.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)()))
         While MyPending.Count > 0
