@@ -18,8 +18,8 @@ Partial Public Class AdomdPivotTable
         Dim MyFamily As String = Nothing, MySide As String = Nothing
         If Not GetShowAsFunction(MyMode, MyFamily, MySide) OrElse mvarCellSet Is Nothing Then Exit Sub
         Dim IsColumn As Boolean = (MySide <> "Top" AndAlso MySide <> "Bottom")
-        Dim MyLines As List(Of Integer) = GetDataLines(Not IsColumn)
-        Dim MySeries As List(Of Integer) = GetDataLines(IsColumn)
+        Dim MyLines As List(Of Integer) = GetDataLines(IsColumn)
+        Dim MySeries As List(Of Integer) = GetDataLines(Not IsColumn)
         If MyLines.Count = 0 OrElse MySeries.Count = 0 Then Exit Sub
         Dim IsPerCell As Boolean = (MyFamily = "PercentInSeries" OrElse MyFamily = "PercentInSet" OrElse MyFamily = "Rank" OrElse MyFamily = "Difference")
         Dim MySetTotal As Double = 0

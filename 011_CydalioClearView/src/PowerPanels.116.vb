@@ -271,6 +271,7 @@ Partial Public Class PowerPanels
         Me.PrepareDistibutionMenus(False)
         Me.PrepareBorderStyles()
         Me.PreparePivotTableStyleMenus()
+        Me.PrepareInsertFunctionMenus()
 
         mvarCmdArgs = MyCmdArgs
 

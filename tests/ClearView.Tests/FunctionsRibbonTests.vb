@@ -1,0 +1,65 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Cydalio.Win.OLAP
+Imports Xunit
+
+''' <summary>
+''' The main window's insert-function menus (PrepareInsertFunctionMenus, from the window's constructor): a function's
+''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off.
+''' </summary>
+Public Class FunctionsRibbonTests
+    Inherits SampleWindowTests
+
+    Private Function OpenTable() As PivotTable
+        Dim MySource As DataSource = SampleSource()
+        Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity], [Measures].[Cost]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyData, "PowerPanel 1")
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        For i As Integer = 1 To 200
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+        Return mvarWindow.PivotTable
+    End Function
+
+    Private Function FunctionButton(ByVal MyMenu As String, ByVal MyMode As PivotShowMode) As C1.Win.C1Ribbon.RibbonToggleButton
+        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
+        Dim MySplit As C1.Win.C1Ribbon.RibbonSplitButton = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)()).Single(Function(g) g.Name = "RGPivotInsertFunctions").Items.OfType(Of C1.Win.C1Ribbon.RibbonSplitButton)().Single(Function(i) i.Name = MyMenu)
+        Return MySplit.Items.OfType(Of C1.Win.C1Ribbon.RibbonToggleButton)().Single(Function(i) MyMode.Equals(i.Tag))
+    End Function
+
+    <Fact>
+    Public Sub TheSumsRightButtonAddsAColumnOfEachRowsSumAndASecondClickTakesItOff()
+        Dim MyTable As PivotTable = OpenTable()
+        Dim MyColumns As Integer() = Enumerable.Range(MyTable.Cols.Fixed, MyTable.Cols.Count - MyTable.Cols.Fixed).ToArray()
+        Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
+        Assert.Equal(2, MyColumns.Length)
+        Dim MyButton As C1.Win.C1Ribbon.RibbonToggleButton = FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SumsRight)
+
+        MyButton.PerformClick()
+
+        Dim MySums As Integer = MyTable.Cols.Count - 1
+        Assert.Equal(MyColumns.Length + MyTable.Cols.Fixed + 1, MyTable.Cols.Count)
+        Assert.Equal(PivotShowMode.SumsRight, CType(MyTable.Cols(MySums).UserData, CalculatedRowCol).PivotShowMode)
+        For Each MyRow As Integer In MyRows
+            Assert.Equal(MyColumns.Sum(Function(c) CDbl(MyTable.GetCellValue(MyRow, c))), CDbl(MyTable(MyRow, MySums)), 6)
+        Next
+
+        MyButton.PerformClick()
+
+        Assert.Equal(MyColumns.Length + MyTable.Cols.Fixed, MyTable.Cols.Count)
+        Assert.Empty(MyTable.CalculatedRowCols)
+    End Sub
+
+End Class
