@@ -43,13 +43,13 @@ Partial Public Class SolutionClient
 
             If mvarSolutionPivotStylesNode Is Nothing Then Return False
 
-            ' Element names come from the .NET type full names, so renaming or moving
+            ' Element names come from the .NET type names, so renaming or moving
             ' SolutionPivotStyle, PivotStyles or PivotStyle changes the XML element names this
             ' writes.
-            Dim myNodeChild As XmlElement = mvarDocument.CreateElement(GetType(SolutionPivotStyle).FullName)
+            Dim myNodeChild As XmlElement = mvarDocument.CreateElement(GetType(SolutionPivotStyle).Name)
             Dim myNameNode As XmlElement = mvarDocument.CreateElement("Name")
             Dim myDescNode As XmlElement = mvarDocument.CreateElement("Description")
-            Dim myPivotStylesNode As XmlElement = mvarDocument.CreateElement(GetType(Olap.Data.PivotStyles).FullName)
+            Dim myPivotStylesNode As XmlElement = mvarDocument.CreateElement(GetType(Olap.Data.PivotStyles).Name)
 
             myNameNode.AppendChild(mvarDocument.CreateTextNode(MyName))
 
@@ -57,14 +57,12 @@ Partial Public Class SolutionClient
 
             Dim PivotStyle As Olap.Data.PivotStyle
             For Each PivotStyle In MyPivotStyles
-                ' A style with an empty name still gets an empty element, so the stored element
-                ' count and order match the input list.
-                Dim myPivotStyle As XmlElement = mvarDocument.CreateElement(GetType(Olap.Data.PivotStyle).FullName)
+                ' Each style gets its element, with its Name and Value as SolutionPivotStyle reads
+                ' them, so the stored element count and order match the input list.
+                Dim myPivotStyle As XmlElement = mvarDocument.CreateElement(GetType(Olap.Data.PivotStyle).Name)
                 If myPivotStyle IsNot Nothing Then
-                    Dim myPivotStyleName As String = CStr(PivotStyle.Name)
-                    If Not String.IsNullOrEmpty(myPivotStyleName) Then
-                        myPivotStyle.InnerText = myPivotStyleName
-                    End If
+                    myPivotStyle.AppendChild(mvarDocument.CreateElement("Name")).InnerText = CStr(PivotStyle.Name)
+                    myPivotStyle.AppendChild(mvarDocument.CreateElement("Value")).InnerText = CStr(PivotStyle.Value)
                     myPivotStylesNode.AppendChild(myPivotStyle)
                 End If
             Next
@@ -81,7 +79,7 @@ Partial Public Class SolutionClient
             ' keeps the entry while the method returns False.
             mvarDocument.Save(mvarConfigFile)
             ' The styles are read again only after the file has been written.
-            mvarSolutionPivotStyles.Clear()
+            Me.SolutionPivotStyles.Clear()
 
             Return True
         Catch ex As Exception

@@ -68,11 +68,8 @@ Partial Public Class SolutionClient
                     For Each C As PivotStyle In myPivotStyle.PivotStyles
                         Dim S As XmlElement = mvarDocument.CreateElement(GetType(PivotStyle).Name)
                         If Not S Is Nothing Then
-                            Dim X As String = C.Name
-                            ' A style with an empty name still gets an empty element.
-                            If Not String.IsNullOrEmpty(X) Then
-                                S.InnerText = X
-                            End If
+                            S.AppendChild(mvarDocument.CreateElement("Name")).InnerText = C.Name
+                            S.AppendChild(mvarDocument.CreateElement("Value")).InnerText = CStr(C.Value)
                             myPivotStylesElement.AppendChild(S)
                         End If
 
