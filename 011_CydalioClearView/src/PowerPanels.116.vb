@@ -272,6 +272,8 @@ Partial Public Class PowerPanels
         Me.PrepareBorderStyles()
         Me.PreparePivotTableStyleMenus()
         Me.PrepareInsertFunctionMenus()
+        Me.CreatePieGraphElements()
+        Me.CreateScatterGraphElements()
 
         mvarCmdArgs = MyCmdArgs
 

@@ -194,6 +194,8 @@ Partial Public Class PowerPanels
         Dim MyHasTable As Boolean = Me.PivotTable IsNot Nothing
         Me.RCTTable.Visible = MyHasTable
         Me.PreparePivotTableStyleMenus()
+        If MyHasTable Then Me.PreparePivotGraph2dMenus(Me.PivotTable)
+        If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable
         Me.RCTSnapshot.Visible = MyHasTable
         Me.RCTSparkline.Visible = MyHasTable

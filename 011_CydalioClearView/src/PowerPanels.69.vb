@@ -70,6 +70,89 @@ Partial Public Class PowerPanels
 
 #End Region
 
+    ''' <summary>
+    ''' Rebuilds the 2D graph menu for the current pivot panel, with one button per measure,
+    ''' each routed to OnAddGraphToPanel with its own PivotGraphQuery.
+    ''' </summary>
+    Private Sub PreparePivotGraph2dMenus(ByVal MyPivotTable As PivotTable)
+
+        Dim PivotGraphPanel As SmartPanel
+        Dim PivotGraphMeasures As PivotMeasures
+        Dim PivotGraphMeasure As PivotMeasure
+
+        Dim GraphMenu As RibbonButton
+        Dim GraphMenuQuery As PivotGraphQuery
+        Dim AddGraphMenu As RibbonButton
+        Dim AddGraphQuery As PivotGraphQuery
+        Dim MenuQuery As PivotGraphQuery
+
+        ' Clearing comes before any early exit, so no panel or no measures leaves an empty
+        ' menu and a Nothing Tag, never stale entries from the previous panel.
+        Me.RSBPivotGraph2D.Items.Clear()
+        Me.RSBPivotGraph2D.Tag = Nothing
+
+        PivotGraphPanel = TryCast(MyPivotTable.Parent, SmartPanel)
+        If PivotGraphPanel Is Nothing Then Exit Sub
+
+        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
+        If PivotGraphMeasures Is Nothing Then Exit Sub
+        If PivotGraphMeasures.Count <= 0 Then Exit Sub
+
+        For Each PivotGraphMeasure In PivotGraphMeasures
+
+            GraphMenu = New RibbonButton(CType(PivotGraphMeasure, PivotMeasure).Caption)
+            GraphMenu.SmallImage = Me.ImageList16.Images(77)
+
+            GraphMenuQuery = New PivotGraphQuery
+            GraphMenuQuery.Caption = PivotGraphMeasure.Caption
+            GraphMenuQuery.UniqueName = CType(PivotGraphMeasure, PivotMeasure).Name
+            GraphMenuQuery.PanelID = CType(PivotGraphPanel, SmartPanel).ID
+            ' A per-measure query keeps the single measure in Tag, while the all-measures
+            ' queries below keep the collection.
+            GraphMenuQuery.Tag = PivotGraphMeasure
+
+            GraphMenu.Tag = GraphMenuQuery
+
+            AddHandler GraphMenu.Click, AddressOf OnAddGraphToPanel
+            Me.RSBPivotGraph2D.Items.Add(GraphMenu)
+
+        Next
+
+        ' The "..." entry appears only when there are at least two measures. Its query has an
+        ' empty caption and unique name, and its Tag holds the whole measures collection, not
+        ' a single measure.
+        If Me.RSBPivotGraph2D.Items.Count > 1 Then
+
+            Me.RSBPivotGraph2D.Items.Add(New RibbonSeparator)
+
+            AddGraphMenu = New RibbonButton("...")
+
+            AddGraphQuery = New PivotGraphQuery
+            AddGraphQuery.Caption = String.Empty
+            AddGraphQuery.UniqueName = String.Empty
+            AddGraphQuery.PanelID = CType(PivotGraphPanel, SmartPanel).ID
+            AddGraphQuery.Tag = PivotGraphMeasures
+
+            AddGraphMenu.Tag = AddGraphQuery
+
+            AddHandler AddGraphMenu.Click, AddressOf OnAddGraphToPanel
+            Me.RSBPivotGraph2D.Items.Add(AddGraphMenu)
+
+        End If
+
+        If Me.RSBPivotGraph2D.Items.Count > 0 Then
+
+            MenuQuery = New PivotGraphQuery
+            MenuQuery.Caption = String.Empty
+            MenuQuery.UniqueName = String.Empty
+            MenuQuery.PanelID = CType(PivotGraphPanel, SmartPanel).ID
+            MenuQuery.Tag = PivotGraphMeasures
+
+            Me.RSBPivotGraph2D.Tag = MenuQuery
+
+        End If
+
+    End Sub
 
     ''' <summary>
     ''' Clicking the split button itself charts the all-measures query stored in its Tag. It
@@ -94,6 +177,61 @@ Partial Public Class PowerPanels
 
     End Sub
 
+    ''' <summary>
+    ''' Same build as the 2D menu, except there is no separator or "..." entry. The split button
+    ''' Tag gets the all-measures query whenever at least one measure was listed.
+    ''' </summary>
+    Private Sub PreparePivotGraph3DMenus(ByVal MyPivotTable As PivotTable)
+
+        Dim PivotGraph3DPanel As SmartPanel
+        Dim PivotGraphMeasures As PivotMeasures
+        Dim PivotGraphMeasure As PivotMeasure
+        Dim GraphMenu As RibbonButton
+        Dim GraphMenuQuery As PivotGraph3DQuery
+        Dim AddGraphQuery As PivotGraph3DQuery
+
+        ' Cleared before the early exits for the same reason as the 2D menu.
+        Me.RSBPivotGraph3D.Items.Clear()
+        Me.RSBPivotGraph3D.Tag = Nothing
+
+        PivotGraph3DPanel = TryCast(MyPivotTable.Parent, SmartPanel)
+        If PivotGraph3DPanel Is Nothing Then Exit Sub
+
+        PivotGraphMeasures = CType(MyPivotTable.PivotData.PivotMeasures, PivotMeasures)
+        If PivotGraphMeasures Is Nothing Then Exit Sub
+        If PivotGraphMeasures.Count <= 0 Then Exit Sub
+
+        For Each PivotGraphMeasure In PivotGraphMeasures
+
+            GraphMenu = New RibbonButton(PivotGraphMeasure.Caption)
+            GraphMenu.SmallImage = Me.ImageList16.Images(77)
+
+            GraphMenuQuery = New PivotGraph3DQuery
+            GraphMenuQuery.Caption = PivotGraphMeasure.Caption
+            GraphMenuQuery.UniqueName = PivotGraphMeasure.Name
+            GraphMenuQuery.PanelID = CType(PivotGraph3DPanel, SmartPanel).ID
+            GraphMenuQuery.Tag = PivotGraphMeasure
+
+            GraphMenu.Tag = GraphMenuQuery
+
+            AddHandler GraphMenu.Click, AddressOf OnAddGraphToPanel
+            Me.RSBPivotGraph3D.Items.Add(GraphMenu)
+
+        Next
+
+        If Me.RSBPivotGraph3D.Items.Count > 0 Then
+
+            AddGraphQuery = New PivotGraph3DQuery
+            AddGraphQuery.Caption = String.Empty
+            AddGraphQuery.UniqueName = String.Empty
+            AddGraphQuery.PanelID = CType(PivotGraph3DPanel, SmartPanel).ID
+            AddGraphQuery.Tag = PivotGraphMeasures
+
+            Me.RSBPivotGraph3D.Tag = AddGraphQuery
+
+        End If
+
+    End Sub
 
     ''' <summary>
     ''' Syncs the pivot options menu with the given table's settings. A Nothing table leaves the

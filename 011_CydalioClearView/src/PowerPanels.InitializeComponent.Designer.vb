@@ -2850,6 +2850,7 @@ Partial Class PowerPanels
         Me.Name = "PowerPanels"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "PowerPanels"
+        Me.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Blue
         CType(Me.CPRibbon, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.CVSTatusBar, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.CommandDockRight, System.ComponentModel.ISupportInitialize).EndInit()

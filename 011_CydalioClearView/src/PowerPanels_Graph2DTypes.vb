@@ -13,12 +13,12 @@ Partial Public Class PowerPanels
 #Region "Graph Designing Elements"
 
     ''' <summary>
-    ''' Builds the pie menu only once. Any item already in RMGraphPie makes this a no-op, so
+    ''' Builds the pie menu only once. Any item already in GraphType2DPie makes this a no-op, so
     ''' repeated calls neither duplicate the buttons nor attach a second Click handler.
     ''' </summary>
     Private Sub CreatePieGraphElements()
 
-        If RMGraphPie.Items.Count > 0 Then
+        If GraphType2DPie.Items.Count > 0 Then
             Exit Sub
         End If
 
@@ -50,79 +50,44 @@ Partial Public Class PowerPanels
 
         ' The order added here is the menu order: each label heads its group, and Stacked sits
         ' before Exploded in both the 2D and 3D groups.
-        RMGraphPie.Items.Add(Me.RLGraph2DPie)
-        RMGraphPie.Items.Add(Me.RBGraph2DPie)
-        RMGraphPie.Items.Add(Me.RBGraph2DPieStacked)
-        RMGraphPie.Items.Add(Me.RBGraph2DPieExploded)
-        RMGraphPie.Items.Add(Me.RLGraph3DPie)
-        RMGraphPie.Items.Add(Me.RBGraph3DPie)
-        RMGraphPie.Items.Add(Me.RBGraph3DPieStacked)
-        RMGraphPie.Items.Add(Me.RBGraph3DPieExploded)
+        GraphType2DPie.Items.Add(Me.RLGraph2DPie)
+        GraphType2DPie.Items.Add(Me.RBGraph2DPie)
+        GraphType2DPie.Items.Add(Me.RBGraph2DPieStacked)
+        GraphType2DPie.Items.Add(Me.RBGraph2DPieExploded)
+        GraphType2DPie.Items.Add(Me.RLGraph3DPie)
+        GraphType2DPie.Items.Add(Me.RBGraph3DPie)
+        GraphType2DPie.Items.Add(Me.RBGraph3DPieStacked)
+        GraphType2DPie.Items.Add(Me.RBGraph3DPieExploded)
 
         ' Each button's Tag holds the chart type it stands for. The labels get no Tag.
         Me.RBGraph2DPie.Tag = Cydalio.Common.Graph.Graph2dType.Pie
         Me.RBGraph2DPieStacked.Tag = Cydalio.Common.Graph.Graph2dType.PieStacked
         Me.RBGraph2DPieExploded.Tag = Cydalio.Common.Graph.Graph2dType.PieExploded
         Me.RBGraph3DPie.Tag = Cydalio.Common.Graph.Graph2dType.Pie3D
-        Me.RBGraph3DPieStacked.Tag = Cydalio.Common.Graph.Graph2dType.PieStacked3D
-        Me.RBGraph3DPieExploded.Tag = Cydalio.Common.Graph.Graph2dType.PieExploded3D
+        Me.RBGraph3DPieStacked.Tag = Cydalio.Common.Graph.Graph2dType.Pie3DStacked
+        Me.RBGraph3DPieExploded.Tag = Cydalio.Common.Graph.Graph2dType.Pie3DExploded
 
         ' Only items whose exact type is RibbonButton get the handler, so the labels are skipped.
         ' A subclass of RibbonButton would not match this comparison.
-        For Each ctrl As Object In RMGraphPie.Items
+        For Each ctrl As Object In GraphType2DPie.Items
             If ctrl.GetType() Is GetType(C1.Win.C1Ribbon.RibbonButton) Then
                 AddHandler DirectCast(ctrl, C1.Win.C1Ribbon.RibbonButton).Click, AddressOf OnGraphTypeOthers
             End If
         Next
 
     End Sub
-    ''' <summary>
-    ''' Maps the clicked button to a chart type by reference, then redraws. A sender that matches no
-    ''' case still causes a refresh.
-    ''' </summary>
-    Private Sub OnGraphTypePie(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim activeGraph As Cydalio.Win.OLAP.PivotGraph
-
-        If MySender Is Nothing Then
-            Exit Sub
-        End If
-
-        ' CType needs the active MDI child to be a PivotGraph or no child at all. With no active
-        ' child, the check below exits.
-        activeGraph = CType(Me.ActiveMdiChild, Cydalio.Win.OLAP.PivotGraph)
-
-        If activeGraph Is Nothing Then
-            Exit Sub
-        End If
-
-        ' Select Case True takes the first case whose reference comparison holds.
-        Select Case True
-            Case MySender Is Me.RBGraph2DPie
-                activeGraph.PivotGraph_Type = Cydalio.Common.Graph.Graph2dType.Pie
-            Case MySender Is Me.RBGraph2DPieExploded
-                activeGraph.PivotGraph_Type = Cydalio.Common.Graph.Graph2dType.PieExploded
-            Case MySender Is Me.RBGraph3DPie
-                activeGraph.PivotGraph_Type = Cydalio.Common.Graph.Graph2dType.Pie3D
-            Case MySender Is Me.RBGraph3DPieExploded
-                activeGraph.PivotGraph_Type = Cydalio.Common.Graph.Graph2dType.PieExploded3D
-        End Select
-
-        ' Runs after the type is set, so the redraw uses the new type.
-        Me.RefreshSingleGraph()
-
-    End Sub
     Private Sub CreateScatterGraphElements()
 
         ' Same create-once guard as the pie menu. Any existing item skips creation.
-        If RMGraphScatter.Items.Count > 0 Then
+        If GraphType2DScatter.Items.Count > 0 Then
             Exit Sub
         End If
 
         Me.RLGraph2dScatter = New C1.Win.C1Ribbon.RibbonLabel
         Me.RBGraph2dScatteredOnlyMarkers = New C1.Win.C1Ribbon.RibbonButton
 
-        RMGraphScatter.Items.Add(Me.RLGraph2dScatter)
-        RMGraphScatter.Items.Add(Me.RBGraph2dScatteredOnlyMarkers)
+        GraphType2DScatter.Items.Add(Me.RLGraph2dScatter)
+        GraphType2DScatter.Items.Add(Me.RBGraph2dScatteredOnlyMarkers)
 
         Me.RLGraph2dScatter.Name = "RLGraph2dScatter"
         Me.RLGraph2dScatter.Text = "Scatter"
@@ -141,8 +106,8 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        ' Same cast rule as the pie handler: the active child must be a PivotGraph or absent.
-        activeGraph = CType(Me.ActiveMdiChild, Cydalio.Win.OLAP.PivotGraph)
+        ' The current sheet's graph; with none the click does nothing.
+        activeGraph = Me.PivotGraph
 
         If activeGraph Is Nothing Then
             Exit Sub
@@ -150,62 +115,8 @@ Partial Public Class PowerPanels
 
         Select Case True
             Case MySender Is Me.RBGraph2dScatteredOnlyMarkers
-                activeGraph.PivotGraph_Type = Cydalio.Common.Graph.Graph2dType.Scatter
+                activeGraph.Graph2dType = Cydalio.Common.Graph.Graph2dType.Scatter
         End Select
-
-    End Sub
-    Private Sub CreateAreaGraphElements()
-
-        ' Same create-once guard. Because handlers are attached only inside it, each button keeps
-        ' a single Click handler.
-        If RMGraphArea.Items.Count > 0 Then
-            Exit Sub
-        End If
-
-        Me.RLGraph2dArea = New C1.Win.C1Ribbon.RibbonLabel
-        Me.RBGraph2dAreaClustered = New C1.Win.C1Ribbon.RibbonButton
-        Me.RBGraph2dAreaStacked = New C1.Win.C1Ribbon.RibbonButton
-        Me.RBGraph2dArea100Percent = New C1.Win.C1Ribbon.RibbonButton
-        Me.RLGraph3dArea = New C1.Win.C1Ribbon.RibbonLabel
-        Me.RBGraph3dAreaClustered = New C1.Win.C1Ribbon.RibbonButton
-        Me.RBGraph3dAreaStacked = New C1.Win.C1Ribbon.RibbonButton
-        Me.RBGraph3dArea100Percent = New C1.Win.C1Ribbon.RibbonButton
-
-        ' Items are added before Name, Text and ToolTip are set. The menu holds these same
-        ' objects, so the later settings still show.
-        RMGraphArea.Items.Add(Me.RLGraph2dArea)
-        RMGraphArea.Items.Add(Me.RBGraph2dAreaClustered)
-        RMGraphArea.Items.Add(Me.RBGraph2dAreaStacked)
-        RMGraphArea.Items.Add(Me.RBGraph2dArea100Percent)
-        RMGraphArea.Items.Add(Me.RLGraph3dArea)
-        RMGraphArea.Items.Add(Me.RBGraph3dAreaClustered)
-        RMGraphArea.Items.Add(Me.RBGraph3dAreaStacked)
-        RMGraphArea.Items.Add(Me.RBGraph3dArea100Percent)
-
-        Me.RLGraph2dArea.Name = "RLGraph2dArea"
-        Me.RLGraph2dArea.Text = "2D Area"
-        Me.RBGraph2dAreaClustered.Name = "RBGraph2dAreaClustered"
-        Me.RBGraph2dAreaClustered.ToolTip = "Clustered Area"
-        Me.RBGraph2dAreaStacked.Name = "RBGraph2dArearStacked"
-        Me.RBGraph2dAreaStacked.ToolTip = "Stacked Area"
-        Me.RBGraph2dArea100Percent.Name = "RBGraph2dArea100Percent"
-        Me.RBGraph2dArea100Percent.ToolTip = "100% Area"
-        Me.RLGraph3dArea.Name = "RLGraph3dArea"
-        Me.RLGraph3dArea.Text = "3D Area"
-        Me.RBGraph3dAreaClustered.Name = "RBGraph3dAreaClustered"
-        Me.RBGraph3dAreaClustered.ToolTip = "3-D Clustered Area"
-        Me.RBGraph3dAreaStacked.Name = "RBGraph3dArearStacked"
-        Me.RBGraph3dAreaStacked.ToolTip = "Stacked Area in 3-D"
-        Me.RBGraph3dArea100Percent.Name = "RBGraph3dArea100Percent"
-        Me.RBGraph3dArea100Percent.ToolTip = "100% Area in 3-D"
-
-        ' All six area buttons share one handler. The two labels are left without one.
-        AddHandler Me.RBGraph2dAreaClustered.Click, AddressOf OnGraphTypeArea
-        AddHandler Me.RBGraph2dAreaStacked.Click, AddressOf OnGraphTypeArea
-        AddHandler Me.RBGraph2dArea100Percent.Click, AddressOf OnGraphTypeArea
-        AddHandler Me.RBGraph3dAreaClustered.Click, AddressOf OnGraphTypeArea
-        AddHandler Me.RBGraph3dAreaStacked.Click, AddressOf OnGraphTypeArea
-        AddHandler Me.RBGraph3dArea100Percent.Click, AddressOf OnGraphTypeArea
 
     End Sub
 #End Region

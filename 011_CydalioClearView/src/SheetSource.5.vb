@@ -88,7 +88,7 @@ Partial Public Class SheetSource
 
         End If
 
-        MyPanel = mvarOwnerDocument.GetPanelByPanelID(MyPivotGraphQuery.PanelID)
+        MyPanel = mvarOwnerDocument.GetPanelByID(MyPivotGraphQuery.PanelID)
 
         If MyPanel Is Nothing Then
 

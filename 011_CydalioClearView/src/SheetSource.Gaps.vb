@@ -195,4 +195,12 @@ Partial Public Class SheetSource
         If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
         Me.AddPivotGraph2d(MyPivotGraphQuery)
     End Sub
+
+    ''' <summary>
+    ''' The 3D graph of the query, in a new panel of the current group when MyCreatePanel.
+    ''' </summary>
+    Public Overrides Sub AddPivotGraph3dMore(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraph3DQuery, Optional ByVal MyCreatePanel As Boolean = False)
+        If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
+        Me.AddPivotGraph3d(MyPivotGraphQuery)
+    End Sub
 End Class

@@ -522,7 +522,7 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.BeginExecute
                     SetPanelProgress(My.Resources.Executing & "...", True)
 
-                Case PivotTableEvents.EndExecute
+                Case PivotTableEvents.EndExecute, PivotTableEvents.DisplayedCellset
                     SetPanelProgress(My.Resources.Ready, False)
 
                     If Not IsDocumentChanged Then

@@ -1,0 +1,65 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Graph
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The main window's chart ribbon: the Pivot Graph 2D menu (PreparePivotGraph2dMenus, from InitialiseRibbon) charts a
+''' measure of the report's pivot table in a new panel, and the Graph tab's chart type buttons (CreatePieGraphElements,
+''' from the window's constructor) change that graph's type.
+''' </summary>
+Public Class GraphRibbonTests
+    Inherits SampleWindowTests
+
+    Private Function ExecuteSampleReport() As C1Ribbon
+        Dim MySource As DataSource = SampleSource()
+        Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyData, "PowerPanel 1")
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        For i As Integer = 1 To 200
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+        Return FindAll(Of C1Ribbon)(mvarWindow).Single()
+    End Function
+
+    Private Shared Function RibbonItem(Of T As RibbonItem)(ByVal MyItems As IEnumerable(Of RibbonItem), ByVal MyName As String) As T
+        Return MyItems.OfType(Of T)().Single(Function(i) i.Name = MyName)
+    End Function
+
+    Private Shared Function GroupItems(ByVal MyRibbon As C1Ribbon) As IEnumerable(Of RibbonItem)
+        Return MyRibbon.Tabs.Cast(Of RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of RibbonGroup)()).SelectMany(Function(g) g.Items.Cast(Of RibbonItem)())
+    End Function
+
+    <Fact>
+    Public Sub APieButtonMakesTheChartedMeasuresGraphAPie()
+        Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
+        Dim MyGraphMenu As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D")
+        Assert.Null(mvarWindow.PivotGraph)
+
+        MyGraphMenu.Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Application.DoEvents()
+
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
+        Assert.NotNull(MyGraph)
+        Assert.NotEqual(Graph2dType.Pie2D, MyGraph.Graph2dType)
+        Dim MyPieMenu As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "GraphType2DPie")
+
+        RibbonItem(Of RibbonButton)(MyPieMenu.Items.Cast(Of RibbonItem)(), "RBGraph2DPie").PerformClick()
+
+        Assert.Equal(Graph2dType.Pie2D, MyGraph.Graph2dType)
+    End Sub
+
+End Class
