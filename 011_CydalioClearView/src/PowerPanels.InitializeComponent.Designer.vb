@@ -1062,20 +1062,20 @@ Partial Class PowerPanels
         '
         'RSBParameters
         '
-        Me.RSBParameters.Items.Add(Me.RBParameters_Mean)
-        Me.RSBParameters.Items.Add(Me.RBParameters_Median)
-        Me.RSBParameters.Items.Add(Me.RBParameters_0315_Average)
-        Me.RSBParameters.Items.Add(Me.RBParameters_1685_Average)
-        Me.RSBParameters.Items.Add(Me.RBParameters_005_Average)
-        Me.RSBParameters.Items.Add(Me.RBParameters_195Average)
-        Me.RSBParameters.Items.Add(Me.RBParameters_Average_STdDev)
-        Me.RSBParameters.Items.Add(Me.RBParameters_Average_And_StdDev)
-        Me.RSBParameters.Items.Add(Me.RBParameters_Average_3_StdDev)
-        Me.RSBParameters.Items.Add(Me.RBParameters_Average_And_3_StdDev)
-        Me.RSBParameters.Items.Add(Me.RBParameters_20_Maximum)
-        Me.RSBParameters.Items.Add(Me.RBParameters_40_Maximum)
-        Me.RSBParameters.Items.Add(Me.RBParameters_60_Maximum)
-        Me.RSBParameters.Items.Add(Me.RBParameters_80_Maximum)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Mean)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Median)
+        Me.RTGParameters.Items.Add(Me.RBParameters_0315_Average)
+        Me.RTGParameters.Items.Add(Me.RBParameters_1685_Average)
+        Me.RTGParameters.Items.Add(Me.RBParameters_005_Average)
+        Me.RTGParameters.Items.Add(Me.RBParameters_195Average)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Average_STdDev)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Average_And_StdDev)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Average_3_StdDev)
+        Me.RTGParameters.Items.Add(Me.RBParameters_Average_And_3_StdDev)
+        Me.RTGParameters.Items.Add(Me.RBParameters_20_Maximum)
+        Me.RTGParameters.Items.Add(Me.RBParameters_40_Maximum)
+        Me.RTGParameters.Items.Add(Me.RBParameters_60_Maximum)
+        Me.RTGParameters.Items.Add(Me.RBParameters_80_Maximum)
         Me.RSBParameters.Name = "RSBParameters"
         Me.RSBParameters.Text = "Parameters"
         '
@@ -1416,6 +1416,7 @@ Partial Class PowerPanels
         '
         'RGReferencePoint
         '
+        Me.RGReferencePoint.Items.Add(Me.RTBParameter)
         Me.RGReferencePoint.Items.Add(Me.RTBReferenceColor)
         Me.RGReferencePoint.Items.Add(Me.RLReferenceColor)
         Me.RGReferencePoint.Items.Add(Me.RCPReferenceColor)
@@ -2171,7 +2172,6 @@ Partial Class PowerPanels
         Me.RGRepository.Items.Add(Me.RibbonSeparator10)
         Me.RGRepository.Items.Add(Me.RibbonSeparator2)
         Me.RGRepository.Items.Add(Me.RMExplorers)
-        Me.RGRepository.Items.Add(Me.RTBParameter)
         Me.RGRepository.Name = "RGRepository"
         Me.RGRepository.Text = "Repository"
         '

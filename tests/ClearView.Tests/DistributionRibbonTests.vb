@@ -10,7 +10,7 @@ Imports Xunit
 ''' The main window's Distribution Analysis tab (PrepareDistibutionMenus, PrepareLowAreaMenus and PrepareHighAreaMenus, from
 ''' the window's constructor), shown with the report's pivot table: its measure button picks the report's measure in the measure dialog, Run colours that
 ''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
-''' into that many ranges and colours the cells again.
+''' into that many ranges and colours the cells again; its Reference Point group's Median splits the ranges at the median.
 ''' </summary>
 Public Class DistributionRibbonTests
     Inherits SampleWindowTests
@@ -37,6 +37,25 @@ Public Class DistributionRibbonTests
         Assert.Equal(15, MyAnalysis.Ranges.Count)
         Assert.True(CType(MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_10"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
         Assert.False(CType(MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_5"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
+        Me.AssertEachCellHasTheColourOfItsRange(MyTable, MyAnalysis)
+    End Sub
+
+    <Fact>
+    Public Sub TheMedianReferencePointSplitsTheRangesAtTheMeasuresMedian()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
+        Dim MyValues As Double() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).Select(Function(r) CDbl(MyTable.GetCellValue(r, MyTable.Cols.Fixed))).OrderBy(Function(v) v).ToArray()
+        Dim MyMedian As Double = (MyValues((MyValues.Length - 1) \ 2) + MyValues(MyValues.Length \ 2)) / 2
+        Assert.NotEqual(MyMedian, MyAnalysis.ReferenceValue)
+
+        MyItems.Single(Function(i) i.Name = "RBParameters_Median").PerformClick()
+
+        Assert.Equal(Cydalio.Common.Math.Statistics.BalanceValueTypeEnum.Median, MyAnalysis.BalanceValueType)
+        Assert.Equal(MyMedian, MyAnalysis.ReferenceValue, 6)
+        Assert.Equal(MyMedian, CDbl(MyAnalysis.Ranges(MyAnalysis.LowSegments - 1).High), 6)
+        Assert.Equal(MyMedian, CDbl(MyAnalysis.Ranges(MyAnalysis.LowSegments).Low), 6)
         Me.AssertEachCellHasTheColourOfItsRange(MyTable, MyAnalysis)
     End Sub
 
