@@ -740,6 +740,7 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Protected Overrides Sub OnOwnerDrawCell(ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs)
         MyBase.OnOwnerDrawCell(e)
+        If Me.DrawSparklineCell(e) Then Exit Sub
         If mvarCellSet Is Nothing OrElse e.Row < mvarStartRow OrElse e.Col < mvarStartColumn Then Exit Sub
         Dim MyMeasure As Cydalio.Olap.Data.PivotMeasure = Me.GetPivotMeasure(e.Row, e.Col)
         If MyMeasure Is Nothing OrElse Not MyMeasure.PivotDataBar.Valid Then Exit Sub

@@ -9,7 +9,8 @@ Partial Public Class AdomdPivotTable
     ''' Shows the grid function of the mode (the base's ShowMode asks for it) as calculated lines
     ''' beside the data: a column on the left or right (Left, Right and the mode without side),
     ''' a row on the top or bottom (Top, Bottom). Sums, Average, Max, Min, STDDev and Occurences
-    ''' give one line of each data row's (column's) function; PercentInSeries, PercentInSet, Rank
+    ''' give one line of each data row's (column's) function, SparkLines one line whose cells draw
+    ''' each data row's (column's) values; PercentInSeries, PercentInSet, Rank
     ''' and Difference give one line for each data column (row), each of its cells' share of the
     ''' series or of the whole set, rank in the series or difference from the series' previous
     ''' cell. Each line keeps its CalculatedRowCol as its user data and in CalculatedRowCols.
@@ -39,6 +40,8 @@ Partial Public Class AdomdPivotTable
                 MyResults.Add(Enumerable.Range(0, MyLines.Count).Select(Function(P) GetCellFunction(MyFamily, MyValues, P, MySetTotal)).ToList())
             End If
         Next
+        ' SparkLines: each data row's (column's) values go in its cell of the line, which paints them (OnOwnerDrawCell).
+        Dim MySparklines As List(Of Double()) = If(MyFamily = "SparkLines", MyLines.Select(Function(L) Me.GetShowAsValues(L, MySeries, IsColumn).Where(Function(V) V.HasValue).Select(Function(V) V.Value).ToArray()).ToList(), Nothing)
         Me.BeginUpdate()
         Try
             For MyResult As Integer = 0 To MyResults.Count - 1
@@ -50,6 +53,7 @@ Partial Public Class AdomdPivotTable
                     If IsColumn Then Me.Cols(MyIndex).Format = "0.00'%'" Else Me.Rows(MyIndex).Format = "0.00'%'"
                 End If
                 For MyPosition As Integer = 0 To MyLines.Count - 1
+                    If MySparklines IsNot Nothing Then Me.SetUserData(If(IsColumn, MyLines(MyPosition), MyIndex), If(IsColumn, MyIndex, MyLines(MyPosition)), New SparkLineData With {.Data = MySparklines(MyPosition)})
                     Dim MyValue As Double? = MyResults(MyResult)(MyPosition)
                     If Not MyValue.HasValue Then Continue For
                     If IsColumn Then Me(MyLines(MyPosition), MyIndex) = MyValue.Value Else Me(MyIndex, MyLines(MyPosition)) = MyValue.Value
@@ -88,7 +92,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The function and side of a mode by its name (the sides' values differ from one function to
-    ''' the next): False for Normal, the sparklines and the subtotals, which add no line here.
+    ''' the next): False for Normal and the subtotals, which add no line here.
     ''' </summary>
     Private Shared Function GetShowAsFunction(ByVal MyMode As PivotShowMode, ByRef MyFamily As String, ByRef MySide As String) As Boolean
         MyFamily = MyMode.ToString()
@@ -100,7 +104,7 @@ Partial Public Class AdomdPivotTable
                 Exit For
             End If
         Next
-        Return MySide <> "SubTotal" AndAlso {"Sums", "Average", "PercentInSet", "PercentInSeries", "Max", "Min", "Rank", "Difference", "STDDev", "Occurences"}.Contains(MyFamily)
+        Return MySide <> "SubTotal" AndAlso {"Sums", "Average", "PercentInSet", "PercentInSeries", "Max", "Min", "Rank", "Difference", "STDDev", "Occurences", "SparkLines"}.Contains(MyFamily)
     End Function
 
     ''' <summary>Adds a calculated column (row) before or after the data lines and returns its index.</summary>
@@ -116,6 +120,24 @@ Partial Public Class AdomdPivotTable
         MyLine.UserData = New CalculatedRowCol(MyLine.Index, MyMode)
         Me.CalculatedRowCols.Add(CType(MyLine.UserData, CalculatedRowCol))
         Return MyLine.Index
+    End Function
+
+    ''' <summary>
+    ''' Paints a sparklines line's cell: its values with the table's sparkline of the line's side
+    ''' (SparklineGraph), as the Sparkline tab sets it; False for any other cell.
+    ''' </summary>
+    Private Function DrawSparklineCell(ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) As Boolean
+        Dim MySparkline As SparkLineData = TryCast(Me.GetUserData(e.Row, e.Col), SparkLineData)
+        If MySparkline Is Nothing Then Return False
+        Dim MyLine As CalculatedRowCol = If(TryCast(Me.Cols(e.Col).UserData, CalculatedRowCol), TryCast(Me.Rows(e.Row).UserData, CalculatedRowCol))
+        Dim MyFamily As String = Nothing, MySide As String = Nothing
+        GetShowAsFunction(MyLine.PivotShowMode, MyFamily, MySide)
+        Dim MyBounds As Rectangle = e.Bounds
+        MyBounds.Inflate(-2, -2)
+        e.DrawCell(C1.Win.C1FlexGrid.DrawCellFlags.Background Or C1.Win.C1FlexGrid.DrawCellFlags.Border)
+        Me.SparklineGraph(CType([Enum].Parse(GetType(SparklinePosition), MySide), SparklinePosition), Nothing).DrawSparkline(MySparkline, MyBounds, e.Graphics)
+        e.Handled = True
+        Return True
     End Function
 
     ''' <summary>Whether the grid cell lies on a calculated line (no measure's cell of the cell set).</summary>

@@ -8,7 +8,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The main window's insert-function menus (PrepareInsertFunctionMenus, from the window's constructor): a function's
-''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off.
+''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off;
+''' the sparklines button adds a line whose cells draw each data row's values.
 ''' </summary>
 Public Class FunctionsRibbonTests
     Inherits SampleWindowTests
@@ -60,6 +61,27 @@ Public Class FunctionsRibbonTests
 
         Assert.Equal(MyColumns.Length + MyTable.Cols.Fixed, MyTable.Cols.Count)
         Assert.Empty(MyTable.CalculatedRowCols)
+    End Sub
+
+    <Fact>
+    Public Sub TheSparklinesRightButtonAddsAColumnThatDrawsEachRowsValues()
+        Dim MyTable As PivotTable = OpenTable()
+        Dim MyColumns As Integer() = Enumerable.Range(MyTable.Cols.Fixed, MyTable.Cols.Count - MyTable.Cols.Fixed).ToArray()
+        Dim MyRow As Integer = MyTable.Rows.Fixed
+
+        FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SparkLinesRight).PerformClick()
+
+        Dim MyLine As Integer = MyTable.Cols.Count - 1
+        Assert.Equal(PivotShowMode.SparkLinesRight, CType(MyTable.Cols(MyLine).UserData, CalculatedRowCol).PivotShowMode)
+        Dim MyData As SparkLineData = Assert.IsType(Of SparkLineData)(MyTable.GetUserData(MyRow, MyLine))
+        Assert.Equal(MyColumns.Select(Function(c) CDbl(MyTable.GetCellValue(MyRow, c))).ToArray(), CType(MyData.Data, Double()))
+        MyTable.Cols(MyLine).Width = 80
+        Dim MyCell As Drawing.Rectangle = MyTable.GetCellRect(MyRow, MyLine)
+        Using MyImage As New Drawing.Bitmap(MyTable.Width, MyTable.Height)
+            MyTable.DrawToBitmap(MyImage, New Drawing.Rectangle(0, 0, MyTable.Width, MyTable.Height))
+            Dim MyLineColour As Integer = MyTable.SparklineGraph(SparklinePosition.Right, Nothing).SparkLineColor.ToArgb()
+            Assert.Contains(MyLineColour, From x In Enumerable.Range(MyCell.Left, MyCell.Width) From y In Enumerable.Range(MyCell.Top, MyCell.Height) Select MyImage.GetPixel(x, y).ToArgb())
+        End Using
     End Sub
 
 End Class
