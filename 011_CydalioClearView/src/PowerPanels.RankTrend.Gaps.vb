@@ -54,13 +54,14 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' The rank trend menus act on the current rank trend table: the Show group's launcher opens the rank trend
-    ''' explorer, and each check box shows or hides its columns of the table.
+    ''' explorer on it (its statistics and current member grids), and each check box shows or hides its columns of the table.
     ''' </summary>
     Private Sub OnRankTrendMenuClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Dim MyRankTrendTable As RankTrendTable = Me.RankTrendTable
         If MySender Is Nothing OrElse MyRankTrendTable Is Nothing Then Exit Sub
         If MySender Is RGRankTrendShow Then
             Me.ShowExplorer(Me.RankTrendExplorer)
+            Me.RankTrendExplorer.Execute()
         ElseIf MySender Is RTBShowRankTrendStatistics Then
             MyRankTrendTable.ShowStatistics = RTBShowRankTrendStatistics.Checked
         ElseIf MySender Is RTBShowRankTrendRankBehaviour Then

@@ -9,8 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' The main window's rank trend menus (InitialiseRankTrendMenus, from InitialiseRibbon with the current rank trend table):
 ''' a rank analysis over the sample cube opens in the window as the Solutions explorer's CreateRankAnalysis runs it, the
-''' Show group's Statistics check box shows the table's rank statistics columns, and the buttons of the analysis's objects
-''' open its designer (OnShowDesigner).
+''' Show group's Statistics check box shows the table's rank statistics columns, its launcher opens the rank trend explorer,
+''' and the buttons of the analysis's objects open its designer (OnShowDesigner).
 ''' </summary>
 Public Class RankTrendRibbonTests
     Inherits SampleWindowTests
@@ -103,6 +103,26 @@ Public Class RankTrendRibbonTests
         Assert.Equal({"Sales Amount"}, MyMeasures)
         Assert.Equal("Quantity", MyTable.RSData.Measure.Caption)
         Assert.Equal("Quantity", CStr(MyTable(0, 0)))
+    End Sub
+
+
+    ''' <summary>
+    ''' The Show group's launcher (a double click on its caption) opens the rank trend explorer on the table's analysis: its
+    ''' statistics grid ranks each member of the rows (RankTrendExplorer.Execute, PowerPanelsGrid.PrepareTableStyles).
+    ''' </summary>
+    <Fact>
+    Public Sub TheShowLauncherOpensTheRankTrendExplorerOnTheAnalysis()
+        OpenRankAnalysis()
+        Dim MyGroup As C1.Win.C1Ribbon.RibbonGroup = RankTrendGroup("RGRankTrendShow")
+        Dim MyLauncher As Reflection.FieldInfo = GetType(C1.Win.C1Ribbon.RibbonGroup).GetField("DialogLauncherClickEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        CType(MyLauncher.GetValue(MyGroup), EventHandler).Invoke(MyGroup, EventArgs.Empty)
+
+        Dim MyExplorer As RankTrendExplorer = mvarWindow.RankTrendExplorer
+        Assert.True(MyExplorer.Visible)
+        Dim MyGrid As Cydalio.Win.OLAP.PowerPanelsGrid = FindAll(Of Cydalio.Win.OLAP.PowerPanelsGrid)(MyExplorer).Single(Function(g) g.Type = PowerPanelsGridType.RankStatistics)
+        Dim MyRow As Integer = Enumerable.Range(0, MyGrid.Rows.Count).Single(Function(r) CStr(MyGrid(r, 0)) = "Accessories")
+        Assert.Equal({"Accessories", "2", "3", "2", "2.2500"}, Enumerable.Range(0, 5).Select(Function(c) CStr(MyGrid(MyRow, c))).ToArray())
     End Sub
 
 End Class

@@ -42,11 +42,13 @@ Namespace Win.OLAP
             End If
 
             If Me.Styles("DataStyle") Is Nothing Then gridStyle = Nothing Else gridStyle = CType(Me.Styles("DataStyle"), CellStyle)
-            gridStyle.TextAlign = TextAlignEnum.LeftCenter
+            If gridStyle IsNot Nothing Then
+                gridStyle.TextAlign = TextAlignEnum.LeftCenter
 
-            gridStyle.WordWrap = True
-            gridStyle.Border.Width = 1
-            gridStyle.Border.Style = BorderStyleEnum.Flat
+                gridStyle.WordWrap = True
+                gridStyle.Border.Width = 1
+                gridStyle.Border.Style = BorderStyleEnum.Flat
+            End If
 
 
             defineStyles = Not Me.Styles("FixedRowHeaderStyleLine") Is Nothing
