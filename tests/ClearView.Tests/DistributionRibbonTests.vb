@@ -10,7 +10,8 @@ Imports Xunit
 ''' The main window's Distribution Analysis tab (PrepareDistibutionMenus, PrepareLowAreaMenus and PrepareHighAreaMenus, from
 ''' the window's constructor), shown with the report's pivot table: its measure button picks the report's measure in the measure dialog, Run colours that
 ''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
-''' into that many ranges and colours the cells again; its Reference Point group's Median splits the ranges at the median.
+''' into that many ranges and colours the cells again; its Reference Point group's Median splits the ranges at the median;
+''' the chosen measure's Remove item takes the colours off again.
 ''' </summary>
 Public Class DistributionRibbonTests
     Inherits SampleWindowTests
@@ -57,6 +58,24 @@ Public Class DistributionRibbonTests
         Assert.Equal(MyMedian, CDbl(MyAnalysis.Ranges(MyAnalysis.LowSegments - 1).High), 6)
         Assert.Equal(MyMedian, CDbl(MyAnalysis.Ranges(MyAnalysis.LowSegments).Low), 6)
         Me.AssertEachCellHasTheColourOfItsRange(MyTable, MyAnalysis)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheChosenMeasuresDistributionTakesItsColoursOffTheTable()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Dim MySelected As C1.Win.C1Ribbon.RibbonSplitButton = CType(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"), C1.Win.C1Ribbon.RibbonSplitButton)
+        Me.ChooseTheMeasureInItsDialog(MySelected)
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+        Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
+        Assert.All(MyRows, Sub(r) Assert.NotNull(MyTable.GetCellStyle(r, MyTable.Cols.Fixed)))
+
+        MySelected.Items.OfType(Of C1.Win.C1Ribbon.RibbonMenu)().Single().Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Last().PerformClick()
+
+        Assert.All(MyRows, Sub(r) Assert.Null(MyTable.GetCellStyle(r, MyTable.Cols.Fixed)))
+        Assert.Equal("(none)", MySelected.Text)
+        Assert.Null(mvarWindow.DistributionAnalysis)
+        Assert.Empty(MySelected.Items.OfType(Of C1.Win.C1Ribbon.RibbonMenu)())
     End Sub
 
     Private Function ExecuteMonthlyQuantities() As Cydalio.Win.OLAP.PivotTable
