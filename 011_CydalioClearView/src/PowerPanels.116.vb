@@ -274,6 +274,11 @@ Partial Public Class PowerPanels
         Me.PrepareInsertFunctionMenus()
         Me.CreatePieGraphElements()
         Me.CreateScatterGraphElements()
+        Me.CreateBarGraphElements()
+        Me.CreateColumnGraphElements()
+        Me.CreateLineGraphElements()
+        Me.CreateAreaGraphElements()
+        Me.CreateOtherGraphElements()
 
         mvarCmdArgs = MyCmdArgs
 

@@ -27,80 +27,7 @@ Partial Public Class PowerPanels
 
 #Region " Legend Style "
 
-    ''' <summary>
-    ''' Handles all five orientation buttons, not just Auto. A Nothing sender leaves both the
-    ''' chart and the check marks unchanged.
-    ''' </summary>
-    Private Sub OnLegendOrientationAuto(ByVal MySender As Object, ByVal e As System.EventArgs)
-        If MySender Is Nothing Then
-            Exit Sub
-        End If
 
-        ' CType gives Nothing only when no control is returned. A control of another type
-        ' raises InvalidCastException, so the check below does not catch it.
-        Dim graph As PivotGraph = CType(GetPowerPanelControl(), PivotGraph)
-        If graph Is Nothing Then
-            Exit Sub
-        End If
-
-        ' Every check is cleared first. The checked button is then taken from the chart's
-        ' orientation after assignment, so the ribbon shows what the legend actually holds.
-        RTBLegendOrientationAuto.Checked = False
-        RTBLegendOrientationVertical.Checked = False
-        RBLegendOrientationOption3.Checked = False
-        RTBLegendOrientationHorizontal.Checked = False
-        RBLegendOrientationOption4.Checked = False
-
-        ' If the sender is none of the five buttons, the orientation is left as it was. The
-        ' second Select then restores the matching check.
-        Select Case True
-            Case MySender Is RTBLegendOrientationAuto
-                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Auto
-            Case MySender Is RTBLegendOrientationVertical
-                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Vertical
-            Case MySender Is RBLegendOrientationOption3
-                ' Values 3 and 4 are cast from integers. They must match the casts in the
-                ' Select below, or no button ends up checked.
-                graph.Legend.Orientation = CType(3, C1.Win.C1Chart.LegendOrientationEnum)
-            Case MySender Is RTBLegendOrientationHorizontal
-                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Horizontal
-            Case MySender Is RBLegendOrientationOption4
-                graph.Legend.Orientation = CType(4, C1.Win.C1Chart.LegendOrientationEnum)
-        End Select
-
-        ' If the orientation is none of these five values, every button stays unchecked.
-        Select Case graph.Legend.Orientation
-            Case C1.Win.C1Chart.LegendOrientationEnum.Auto
-                RTBLegendOrientationAuto.Checked = True
-            Case C1.Win.C1Chart.LegendOrientationEnum.Horizontal
-                RTBLegendOrientationHorizontal.Checked = True
-            Case C1.Win.C1Chart.LegendOrientationEnum.Vertical
-                RTBLegendOrientationVertical.Checked = True
-            Case CType(3, C1.Win.C1Chart.LegendOrientationEnum)
-                RBLegendOrientationOption3.Checked = True
-            Case CType(4, C1.Win.C1Chart.LegendOrientationEnum)
-                RBLegendOrientationOption4.Checked = True
-        End Select
-    End Sub
-
-    Private Sub OnRBLegendStyle(ByVal sender As Object, ByVal e As System.EventArgs)
-        ' The style editor is not opened when the current panel control is not a graph.
-        Dim graph As PivotGraph = CType(GetPowerPanelControl(), PivotGraph)
-        If graph Is Nothing Then
-            Exit Sub
-        End If
-
-        ' Style-only mode is set only when the explorer is about to open. An explorer that is
-        ' already shown keeps its current mode.
-        If Not GetGraphStyleExplorer().IsShown Then
-            GetGraphStyleExplorer().OnlyStyleMode = True
-        End If
-        ' The explorer is shown before its styles are initialised for this graph, with the
-        ' legend selected.
-        Me.ShowExplorer(GetGraphStyleExplorer())
-        ' DirectCast requires the explorer to be a GraphStylesExplorer and raises otherwise.
-        DirectCast(GetGraphStyleExplorer(), GraphStylesExplorer).InitialiseStyles(graph, PivotGraphSelectedStyleEnum.Legend)
-    End Sub
 
 #End Region
 
@@ -112,7 +39,7 @@ Partial Public Class PowerPanels
         ' Any existing item makes this a no-op. This prevents duplicate items and duplicate
         ' Click handlers on repeated calls. It also means the fields are never created if
         ' something else filled the menu first.
-        If RMGraphTypeBar.Items.Count > 0 Then
+        If GraphType2DBar.Items.Count > 0 Then
             Exit Sub
         End If
 
@@ -143,30 +70,30 @@ Partial Public Class PowerPanels
 
         ' The menu shows items in the order they are added: a label for each group, then its
         ' clustered, stacked and 100% buttons.
-        RMGraphTypeBar.Items.Add(RLGraphBar2D)
-        RMGraphTypeBar.Items.Add(RBGraph2dBarClustered)
-        RMGraphTypeBar.Items.Add(RBGraph2dBarStacked)
-        RMGraphTypeBar.Items.Add(RBGraph2dBar100Percent)
+        GraphType2DBar.Items.Add(RLGraphBar2D)
+        GraphType2DBar.Items.Add(RBGraph2dBarClustered)
+        GraphType2DBar.Items.Add(RBGraph2dBarStacked)
+        GraphType2DBar.Items.Add(RBGraph2dBar100Percent)
 
-        RMGraphTypeBar.Items.Add(RLGraphBar3D)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarClustered)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarStacked)
-        RMGraphTypeBar.Items.Add(RBGraph3dBar100Percent)
+        GraphType2DBar.Items.Add(RLGraphBar3D)
+        GraphType2DBar.Items.Add(RBGraph3dBarClustered)
+        GraphType2DBar.Items.Add(RBGraph3dBarStacked)
+        GraphType2DBar.Items.Add(RBGraph3dBar100Percent)
 
-        RMGraphTypeBar.Items.Add(RLGraphBarCylinder)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarCylinderClustered)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarCylinderStacked)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarCylinder100Percent)
+        GraphType2DBar.Items.Add(RLGraphBarCylinder)
+        GraphType2DBar.Items.Add(RBGraph3dBarCylinderClustered)
+        GraphType2DBar.Items.Add(RBGraph3dBarCylinderStacked)
+        GraphType2DBar.Items.Add(RBGraph3dBarCylinder100Percent)
 
-        RMGraphTypeBar.Items.Add(RLGraphBarCone)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarConeClustered)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarConeStacked)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarCone100Percent)
+        GraphType2DBar.Items.Add(RLGraphBarCone)
+        GraphType2DBar.Items.Add(RBGraph3dBarConeClustered)
+        GraphType2DBar.Items.Add(RBGraph3dBarConeStacked)
+        GraphType2DBar.Items.Add(RBGraph3dBarCone100Percent)
 
-        RMGraphTypeBar.Items.Add(RLGraphBarPyramid)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarPyramidClustered)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarPyramidStacked)
-        RMGraphTypeBar.Items.Add(RBGraph3dBarPyramid100Percent)
+        GraphType2DBar.Items.Add(RLGraphBarPyramid)
+        GraphType2DBar.Items.Add(RBGraph3dBarPyramidClustered)
+        GraphType2DBar.Items.Add(RBGraph3dBarPyramidStacked)
+        GraphType2DBar.Items.Add(RBGraph3dBarPyramid100Percent)
 
         ' Label names run RLGraphBar1 to RLGraphBar5 rather than following the field names.
         ' Cylinder, cone and pyramid button names omit "Bar". Any lookup by Name must use

@@ -59,102 +59,45 @@ Partial Public Class PowerPanels
     ' matches no button leaves the graph type unchanged.
     Select Case True
       Case MySender Is RBGraph2dBarClustered
-        MyGraph.PivotGraphType = Graph2dType.Bar2dClustered
+        MyGraph.Graph2dType = Graph2dType.BarClustered
       Case MySender Is RBGraph2dBarStacked
-        MyGraph.PivotGraphType = Graph2dType.Bar2dStacked
+        MyGraph.Graph2dType = Graph2dType.BarStacked
       Case MySender Is RBGraph2dBar100Percent
-        MyGraph.PivotGraphType = Graph2dType.Bar2dPercent
+        MyGraph.Graph2dType = Graph2dType.Bar100Percent
       Case MySender Is RBGraph3dBarClustered
-        MyGraph.PivotGraphType = Graph2dType.Bar3dClustered
+        MyGraph.Graph2dType = Graph2dType.Bar3DClustered
       Case MySender Is RBGraph3dBarStacked
-        MyGraph.PivotGraphType = Graph2dType.Bar3dStacked
+        MyGraph.Graph2dType = Graph2dType.Bar3DStacked
       Case MySender Is RBGraph3dBar100Percent
-        MyGraph.PivotGraphType = Graph2dType.Bar3dPercent
+        MyGraph.Graph2dType = Graph2dType.Bar3D100Percent
       Case MySender Is RBGraph3dBarCylinderClustered
-        MyGraph.PivotGraphType = Graph2dType.Bar3dCylinderClustered
+        MyGraph.Graph2dType = Graph2dType.BarCylinder3DClustered
       Case MySender Is RBGraph3dBarCylinderStacked
-        MyGraph.PivotGraphType = Graph2dType.Bar3dCylinderStacked
+        MyGraph.Graph2dType = Graph2dType.BarCylinder3DStacked
       Case MySender Is RBGraph3dBarCylinder100Percent
-        MyGraph.PivotGraphType = Graph2dType.Bar3dCylinderPercent
+        MyGraph.Graph2dType = Graph2dType.BarCylinder3D100Percent
       Case MySender Is RBGraph3dBarConeClustered
-        MyGraph.PivotGraphType = Graph2dType.Bar3dConeClustered
+        MyGraph.Graph2dType = Graph2dType.BarCone3DClustered
       Case MySender Is RBGraph3dBarConeStacked
-        MyGraph.PivotGraphType = Graph2dType.Bar3dConeStacked
+        MyGraph.Graph2dType = Graph2dType.BarCone3DStacked
       Case MySender Is RBGraph3dBarCone100Percent
-        MyGraph.PivotGraphType = Graph2dType.Bar3dConePercent
+        MyGraph.Graph2dType = Graph2dType.BarCone3D100Percent
       Case MySender Is RBGraph3dBarPyramidClustered
-        MyGraph.PivotGraphType = Graph2dType.Bar3dPyramidClustered
+        MyGraph.Graph2dType = Graph2dType.BarPyramid3DClustered
       Case MySender Is RBGraph3dBarPyramidStacked
-        MyGraph.PivotGraphType = Graph2dType.Bar3dPyramidStacked
+        MyGraph.Graph2dType = Graph2dType.BarPyramid3DStacked
       Case MySender Is RBGraph3dBarPyramid100Percent
-        MyGraph.PivotGraphType = Graph2dType.Bar3dPyramidPercent
+        MyGraph.Graph2dType = Graph2dType.BarPyramid3D100Percent
     End Select
 
     ' This runs even when no case matched, so the ribbon always reflects the graph's current
     ' type.
-    SetGraphTypeButtons()
+    InitialiseRibbon()
 
   End Sub
 
 #End Region
 
-  Private Sub CreateChartGroupSelection()
-    Dim blnExists As Boolean
 
-    ' Buttons are built only while RibbonGraph has no items, so repeated calls never add
-    ' duplicates or attach a second Click handler.
-    blnExists = (RibbonGraph.Items.Count > 0)
-    If blnExists Then Exit Sub
-
-    RTBChartGroup0 = New RibbonToggleButton
-    RTBChartGroup1 = New RibbonToggleButton
-
-    RTBChartGroup0.Name = "RTBChartGroup0"
-    RTBChartGroup1.Name = "RTBChartGroup1"
-
-    RTBChartGroup0.Text = "Primary"
-    RTBChartGroup1.Text = "Secondary"
-
-    RibbonGraph.Items.Add(RTBChartGroup0)
-    RibbonGraph.Items.Add(RTBChartGroup1)
-
-    AddHandler RTBChartGroup0.Click, AddressOf OnChartGroupSelection
-    AddHandler RTBChartGroup1.Click, AddressOf OnChartGroupSelection
-
-  End Sub
-
-  ''' <summary>
-  ''' Shared Click handler for the Primary and Secondary toggle buttons.
-  ''' </summary>
-  Private Sub OnChartGroupSelection(ByVal MySender As Object, ByVal e As System.EventArgs)
-    Dim MyGraph As PivotGraph
-
-    If MySender Is Nothing Then Exit Sub
-
-    MyGraph = CType(Me.PivotGraph, PivotGraph)
-    If MyGraph Is Nothing Then Exit Sub
-
-    ' Both are cleared first so that at most one stays pressed, making the pair act like option
-    ' buttons.
-    RTBChartGroup0.Pressed = False
-    RTBChartGroup1.Pressed = False
-
-    Select Case True
-      Case MySender Is RTBChartGroup0
-        RTBChartGroup0.Pressed = True
-      Case MySender Is RTBChartGroup1
-        RTBChartGroup1.Pressed = True
-    End Select
-
-    ' The secondary button's pressed state picks the group, so Primary or a click from neither
-    ' button selects the primary group.
-    MyGraph.ActiveChartGroupIndex = RTBChartGroup1.Pressed
-
-    ' The styles list is rebuilt only while shown, so that it lists the styles for the group
-    ' just made active.
-    If CurrentStylesExplorer.Visible Then
-      CType(CurrentStylesExplorer, GraphStylesExplorer).InitialiseStyles(MyGraph, PivotGraphSelectedStyleEnum.Chart)
-    End If
-  End Sub
 
 End Class

@@ -10,14 +10,14 @@ Partial Public Class PowerPanels
 #Region " Column Graph "
 
     ''' <summary>
-    ''' Builds the column-style part of the right-click menu once: five labelled groups of 19
+    ''' Builds the column-style part of the Graph tab's column menu once: five labelled groups of 19
     ''' buttons, all wired to OnGraphTypeColumn.
     ''' </summary>
     Private Sub CreateColumnGraphElements()
         ' Any item already in the menu, not just these, ends the method. The fields are then left
         ' as they were and no handlers are added, so calling it again never adds duplicate items
         ' or handlers.
-        If ContextMenuStripRightClick.Items.Count > 0 Then
+        If GraphType2DColumn.Items.Count > 0 Then
             Exit Sub
         End If
 
@@ -50,30 +50,30 @@ Partial Public Class PowerPanels
 
         ' Items show in the order they are added. Each label must come right before its own
         ' buttons, or the headings will sit over the wrong group.
-        ContextMenuStripRightClick.Items.Add(RLGraph2DColumn)
-        ContextMenuStripRightClick.Items.Add(RBGraph2dColumnClustered)
-        ContextMenuStripRightClick.Items.Add(RBGraph2dColumnStacked)
-        ContextMenuStripRightClick.Items.Add(RBGraph2dColumn100Percent)
-        ContextMenuStripRightClick.Items.Add(RLGraph3DColumn)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnClustered)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnStacked)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumn100Percent)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnMultiRow)
-        ContextMenuStripRightClick.Items.Add(RLGraphColumnCylinder)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnCylinderClustered)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnCylinderStacked)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnCylinder100Percent)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnCylinderMultiRow)
-        ContextMenuStripRightClick.Items.Add(RLGraphColumnCone)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnConeClustered)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnConeStacked)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnCone100Percent)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnConeMultiRow)
-        ContextMenuStripRightClick.Items.Add(RLGraphColumnPyramid)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnPyramidClustered)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnPyramidStacked)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnPyramid100Percent)
-        ContextMenuStripRightClick.Items.Add(RBGraph3dColumnPyramidMultiRow)
+        GraphType2DColumn.Items.Add(RLGraph2DColumn)
+        GraphType2DColumn.Items.Add(RBGraph2dColumnClustered)
+        GraphType2DColumn.Items.Add(RBGraph2dColumnStacked)
+        GraphType2DColumn.Items.Add(RBGraph2dColumn100Percent)
+        GraphType2DColumn.Items.Add(RLGraph3DColumn)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnClustered)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnStacked)
+        GraphType2DColumn.Items.Add(RBGraph3dColumn100Percent)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnMultiRow)
+        GraphType2DColumn.Items.Add(RLGraphColumnCylinder)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnCylinderClustered)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnCylinderStacked)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnCylinder100Percent)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnCylinderMultiRow)
+        GraphType2DColumn.Items.Add(RLGraphColumnCone)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnConeClustered)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnConeStacked)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnCone100Percent)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnConeMultiRow)
+        GraphType2DColumn.Items.Add(RLGraphColumnPyramid)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnPyramidClustered)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnPyramidStacked)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnPyramid100Percent)
+        GraphType2DColumn.Items.Add(RBGraph3dColumnPyramidMultiRow)
 
         '2d column type
         RLGraph2DColumn.Name = "RLGraphColumn1"

@@ -37,66 +37,66 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' Handles the column, cylinder, cone and pyramid buttons. It sets the graph type matching the
-    ''' clicked button, then re-arranges the ribbon group.
+    ''' clicked button, then refreshes the ribbon.
     ''' </summary>
     Private Sub OnGraphTypeColumn(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim Graph As PivotGraph
         If MySender Is Nothing Then Exit Sub
 
         ' Without a current graph there is nothing to restyle, and the ribbon is left as it is.
-        Graph = PowerPanel
+        Graph = Me.PivotGraph
         If Graph Is Nothing Then Exit Sub
 
         ' Each Case compares by reference, so a button only matches if it is the same instance
         ' held in these fields. A sender that matches no Case leaves the graph type as it was.
         Select Case True
             Case MySender Is RBGraph2dColumnClustered
-                Graph.GraphDimensions.Type = Graph2dType.CRV2dClusteredColumn
+                Graph.Graph2dType = Graph2dType.ColumnClustered
             Case MySender Is RBGraph2dColumnStacked
-                Graph.GraphDimensions.Type = Graph2dType.CRV2dStackedColumn
+                Graph.Graph2dType = Graph2dType.ColumnStacked
             Case MySender Is RBGraph2dColumn100Percent
-                Graph.GraphDimensions.Type = Graph2dType.CRV2dPercentColumn
+                Graph.Graph2dType = Graph2dType.Column100Percent
 
             Case MySender Is RBGraph3dColumnClustered
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dClusteredColumn
+                Graph.Graph2dType = Graph2dType.Column3DClustered
             Case MySender Is RBGraph3dColumnStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dStackedColumn
+                Graph.Graph2dType = Graph2dType.Column3DStacked
             Case MySender Is RBGraph3dColumn100Percent
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dPercentColumn
+                Graph.Graph2dType = Graph2dType.Column3D100Percent
             Case MySender Is RBGraph3dColumnMultiRow
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dMultiRowColumn
+                Graph.Graph2dType = Graph2dType.Column3DMultiRow
 
             Case MySender Is RBGraph3dColumnCylinderClustered
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dClusteredColumnCylinder
+                Graph.Graph2dType = Graph2dType.ColumnCylinder3DClustered
             Case MySender Is RBGraph3dColumnCylinderStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dStackedColumnCylinder
+                Graph.Graph2dType = Graph2dType.ColumnCylinder3DStacked
             Case MySender Is RBGraph3dColumnCylinder100Percent
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dPercentColumnCylinder
+                Graph.Graph2dType = Graph2dType.ColumnCylinder3D100Percent
             Case MySender Is RBGraph3dColumnCylinderMultiRow
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dMultiRowColumnCylinder
+                Graph.Graph2dType = Graph2dType.ColumnCylinder3DMultiRow
 
             Case MySender Is RBGraph3dColumnConeClustered
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dClusteredColumnCone
+                Graph.Graph2dType = Graph2dType.ColumnCone3DClustered
             Case MySender Is RBGraph3dColumnConeStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dStackedColumnCone
+                Graph.Graph2dType = Graph2dType.ColumnCone3DStacked
             Case MySender Is RBGraph3dColumnCone100Percent
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dPercentColumnCone
+                Graph.Graph2dType = Graph2dType.ColumnCone3D100Percent
             Case MySender Is RBGraph3dColumnConeMultiRow
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dMultiRowColumnCone
+                Graph.Graph2dType = Graph2dType.ColumnCone3DMultiRow
 
             Case MySender Is RBGraph3dColumnPyramidClustered
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dClusteredColumnPyramid
+                Graph.Graph2dType = Graph2dType.ColumnPyramid3DClustered
             Case MySender Is RBGraph3dColumnPyramidStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dStackedColumnPyramid
+                Graph.Graph2dType = Graph2dType.ColumnPyramid3DStacked
             Case MySender Is RBGraph3dColumnPyramid100Percent
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dPercentColumnPyramid
+                Graph.Graph2dType = Graph2dType.ColumnPyramid3D100Percent
             Case MySender Is RBGraph3dColumnPyramidMultiRow
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dMultiRowColumnPyramid
+                Graph.Graph2dType = Graph2dType.ColumnPyramid3DMultiRow
         End Select
 
         ' This runs after the type is set, so the ribbon reflects the new type. It also runs when
         ' no Case matched.
-        ArrangeGraphElementsIntoRibbonGroup()
+        InitialiseRibbon()
     End Sub
 
 
@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
         ' built. This keeps the handlers below from being attached twice, which would fire
         ' OnRBGraph2DLine twice per click. If anything else puts items in this list first, these
         ' fields stay Nothing.
-        If RibbonGraphType.DropDownItems.Count > 0 Then Exit Sub
+        If GraphType2DLine.DropDownItems.Count > 0 Then Exit Sub
 
         RLGraph2DLine = New RibbonLabel
         RBGraph2DLineNoStacked = New RibbonButton
@@ -144,16 +144,16 @@ Partial Public Class PowerPanels
 
         ' The order of these Add calls is the menu order. Each label comes just before the buttons
         ' it heads.
-        RibbonGraphType.DropDownItems.Add(RLGraph2DLine)
-        RibbonGraphType.DropDownItems.Add(RBGraph2DLineNoStacked)
-        RibbonGraphType.DropDownItems.Add(RBGraph2DLineStacked)
-        RibbonGraphType.DropDownItems.Add(RLGraph2DLineMarkers)
-        RibbonGraphType.DropDownItems.Add(RBGraph2DLineNoStackedMarker)
-        RibbonGraphType.DropDownItems.Add(RBGraph2DLineStackedMarker)
+        GraphType2DLine.DropDownItems.Add(RLGraph2DLine)
+        GraphType2DLine.DropDownItems.Add(RBGraph2DLineNoStacked)
+        GraphType2DLine.DropDownItems.Add(RBGraph2DLineStacked)
+        GraphType2DLine.DropDownItems.Add(RLGraph2DLineMarkers)
+        GraphType2DLine.DropDownItems.Add(RBGraph2DLineNoStackedMarker)
+        GraphType2DLine.DropDownItems.Add(RBGraph2DLineStackedMarker)
 
-        RibbonGraphType.DropDownItems.Add(RLGraph3DLine)
-        RibbonGraphType.DropDownItems.Add(RBGraph3DLineNoStacked)
-        RibbonGraphType.DropDownItems.Add(RBGraph3DLineStacked)
+        GraphType2DLine.DropDownItems.Add(RLGraph3DLine)
+        GraphType2DLine.DropDownItems.Add(RBGraph3DLineNoStacked)
+        GraphType2DLine.DropDownItems.Add(RBGraph3DLineStacked)
 
         ' Only the buttons get Click handlers; the labels are headings and select nothing.
         AddHandler RBGraph2DLineNoStacked.Click, AddressOf Me.OnRBGraph2DLine
@@ -172,37 +172,37 @@ Partial Public Class PowerPanels
         Dim Graph As PivotGraph
         If MySender Is Nothing Then Exit Sub
 
-        Graph = PowerPanel
+        Graph = Me.PivotGraph
         If Graph Is Nothing Then Exit Sub
 
         ' The line buttons share the texts "Line" and "Stacked Line", so a button is matched by
         ' reference with Is, never by its text. The first matching Case wins.
         Select Case True
             Case MySender Is RBGraph2DLineNoStacked
-                Graph.GraphDimensions.Type = Graph2dType.CRV2dLineNoMarker
+                Graph.Graph2dType = Graph2dType.LineClustered
 
             Case MySender Is RBGraph2DLineStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR2dStackedLineNoMarkers
+                Graph.Graph2dType = Graph2dType.LineStacked
 
             ' The buttons under "2D Line with Markers" map to the types without the NoMarker
             ' suffix. The plain "2D Line" buttons map to the NoMarker types above.
             Case MySender Is RBGraph2DLineNoStackedMarker
-                Graph.GraphDimensions.Type = Graph2dType.CRV2dLine
+                Graph.Graph2dType = Graph2dType.LineClusteredMarker
 
             Case MySender Is RBGraph2DLineStackedMarker
-                Graph.GraphDimensions.Type = Graph2dType.CVR2dStackedLine
+                Graph.Graph2dType = Graph2dType.LineStackedMarker
 
             ' The 3D line buttons are wired to this same handler, so 3D cases belong here as well.
             Case MySender Is RBGraph3DLineNoStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dLineNoMarker
+                Graph.Graph2dType = Graph2dType.Line3DClustered
 
             Case MySender Is RBGraph3DLineStacked
-                Graph.GraphDimensions.Type = Graph2dType.CVR3dLine
+                Graph.Graph2dType = Graph2dType.Line3DStacked
         End Select
 
-        ' This runs even when the sender matched no Case, so the ribbon is re-arranged with the
+        ' This runs even when the sender matched no Case, so the ribbon is refreshed with the
         ' type left unchanged.
-        ArrangeGraphElementsIntoRibbonGroup()
+        InitialiseRibbon()
     End Sub
 
 #End Region

@@ -23,32 +23,32 @@ Partial Public Class PowerPanels
 	''' </summary>
 	Private Sub OnGraphTypeArea(ByVal MySender As Object, ByVal e As EventArgs)
 		Dim Graph As PivotGraph
-		' A null sender or no current graph returns early, so the chart menus stay visible.
+		' A null sender or no current graph returns early, before the ribbon is refreshed.
 		If MySender Is Nothing Then
 			Return
 		End If
-		Graph = CurrentGraph
+		Graph = Me.PivotGraph
 		If Graph Is Nothing Then
 			Return
 		End If
 
 		' Compares the sender by reference against the six buttons in order. A sender that matches
-		' none of them leaves the chart type unchanged but still reaches HideGraphMenus.
+		' none of them leaves the chart type unchanged but still refreshes the ribbon.
 		Select Case True
 			Case MySender Is RBGraph2dAreaClustered
-				SetGraph2dType(Graph, Graph2dType.AreaClustered)
+				Graph.Graph2dType = Graph2dType.AreaClustered
 			Case MySender Is RBGraph2dAreaStacked
-				SetGraph2dType(Graph, Graph2dType.AreaStacked)
+				Graph.Graph2dType = Graph2dType.AreaStacked
 			Case MySender Is RBGraph2dArea100Percent
-				SetGraph2dType(Graph, Graph2dType.Area100Percent)
+				Graph.Graph2dType = Graph2dType.Area100Percent
 			Case MySender Is RBGraph3dAreaClustered
-				SetGraph2dType(Graph, Graph2dType.Area3dClustered)
+				Graph.Graph2dType = Graph2dType.Area3dClustered
 			Case MySender Is RBGraph3dAreaStacked
-				SetGraph2dType(Graph, Graph2dType.Area3dStacked)
+				Graph.Graph2dType = Graph2dType.Area3dStacked
 			Case MySender Is RBGraph3dArea100Percent
-				SetGraph2dType(Graph, Graph2dType.Area3d100Percent)
+				Graph.Graph2dType = Graph2dType.Area3d100Percent
 		End Select
-		HideGraphMenus()
+		InitialiseRibbon()
 	End Sub
 
 End Class

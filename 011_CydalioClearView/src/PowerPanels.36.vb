@@ -13,7 +13,7 @@ Partial Public Class PowerPanels
 #Region " "
     ''' <summary>
     ''' Builds the Bubble, Step, Doughnut, Radar and Polar drop-downs under
-    ''' rAppPopup_GraphGroup_LeftSide and wires their buttons to OnGraphTypeOthers. Safe to call
+    ''' GraphType2DOthers and wires their buttons to OnGraphTypeOthers. Safe to call
     ''' repeatedly, because it only builds when that group is empty.
     ''' </summary>
     Private Sub CreateOtherGraphElements()
@@ -55,7 +55,7 @@ Partial Public Class PowerPanels
         Dim moreImages As Boolean
 
         'Elements already created
-        moreImages = Me.rAppPopup_GraphGroup_LeftSide.Items.Count > 0
+        moreImages = Me.GraphType2DOthers.Items.Count > 0
         ' Any item already in the group, including one not added here, stops the whole build.
         ' Without this exit, a second call would add a second set of menus, and the Click handlers
         ' would be attached again.
@@ -80,11 +80,11 @@ Partial Public Class PowerPanels
         mRMGraph2dRadar.Text = "Radar"
         mRMGraph2dPolar.Text = "Polar"
         ' Items appear in the popup in the order they are added here.
-        Me.rAppPopup_GraphGroup_LeftSide.Items.Add(mRMGraph2dBubble)
-        Me.rAppPopup_GraphGroup_LeftSide.Items.Add(mRMGraph2dAreaStepd)
-        Me.rAppPopup_GraphGroup_LeftSide.Items.Add(mRMGraph2dDoughnut)
-        Me.rAppPopup_GraphGroup_LeftSide.Items.Add(mRMGraph2dRadar)
-        Me.rAppPopup_GraphGroup_LeftSide.Items.Add(mRMGraph2dPolar)
+        Me.GraphType2DOthers.Items.Add(mRMGraph2dBubble)
+        Me.GraphType2DOthers.Items.Add(mRMGraph2dAreaStepd)
+        Me.GraphType2DOthers.Items.Add(mRMGraph2dDoughnut)
+        Me.GraphType2DOthers.Items.Add(mRMGraph2dRadar)
+        Me.GraphType2DOthers.Items.Add(mRMGraph2dPolar)
 
         'Popup Bubble
         mRBGraph2dBubble = New C1.Win.C1Ribbon.RibbonButton
@@ -129,12 +129,12 @@ Partial Public Class PowerPanels
         mRBGraph3dAreaStepNoStacked.Text = "Step"
         mRBGraph3dAreaStepStacked.Text = "Stacked Step"
         ' The 3D variants also take their values from Graph2dType.
-        mRBGraph2dAreaStepNoStacked.Tag = Graph2dType.StepNoStacked
+        mRBGraph2dAreaStepNoStacked.Tag = Graph2dType.StepClustered
         mRBGraph2dAreaStepStacked.Tag = Graph2dType.StepStacked
-        mRBGraph2dAreaStepNoStackedMarker.Tag = Graph2dType.StepNoStackedMarker
+        mRBGraph2dAreaStepNoStackedMarker.Tag = Graph2dType.StepClusteredMarker
         mRBGraph2dAreaStepStackedMarker.Tag = Graph2dType.StepStackedMarker
-        mRBGraph3dAreaStepNoStacked.Tag = Graph2dType.StepNoStacked3D
-        mRBGraph3dAreaStepStacked.Tag = Graph2dType.StepStacked3D
+        mRBGraph3dAreaStepNoStacked.Tag = Graph2dType.Step3DClustered
+        mRBGraph3dAreaStepStacked.Tag = Graph2dType.Step3DStacked
         ' The add order must be kept as label, then its buttons. Moving a button changes which
         ' heading it appears under.
         mRMGraph2dAreaStepd.Items.Add(mRLGraph2dAreaStep)
@@ -176,8 +176,8 @@ Partial Public Class PowerPanels
         mRBGraph2dDoughExploded.Tag = Graph2dType.DoughnutExploded
         mRBGraph2dDoughStacked.Tag = Graph2dType.DoughnutStacked
         mRBGraph3dDoughnut.Tag = Graph2dType.Doughnut3D
-        mRBGraph3dDoughExploded.Tag = Graph2dType.DoughnutExploded3D
-        mRBGraph3dDoughStacked.Tag = Graph2dType.DoughnutStacked3D
+        mRBGraph3dDoughExploded.Tag = Graph2dType.Doughnut3DExploded
+        mRBGraph3dDoughStacked.Tag = Graph2dType.Doughnut3DStacked
         mRMGraph2dDoughnut.Items.Add(mRLGraph2dDoughnut)
         mRMGraph2dDoughnut.Items.Add(mRBGraph2dDoughnut)
         mRMGraph2dDoughnut.Items.Add(mRBGraph2dDoughExploded)
@@ -213,9 +213,9 @@ Partial Public Class PowerPanels
         mRBGraph2dRadarFilledStacked.Text = "Radar Filled and Stacked"
         mRBGraph2dRadar.Tag = Graph2dType.Radar
         mRBGraph2dRadarMarkers.Tag = Graph2dType.RadarMarkers
-        mRBGraph2dRadarStacked.Tag = Graph2dType.StackedRadar
-        mRBGraph2dRadarFilled.Tag = Graph2dType.FilledRadar
-        mRBGraph2dRadarFilledStacked.Tag = Graph2dType.FilledStackedRadar
+        mRBGraph2dRadarStacked.Tag = Graph2dType.RadarStacked
+        mRBGraph2dRadarFilled.Tag = Graph2dType.RadarFilled
+        mRBGraph2dRadarFilledStacked.Tag = Graph2dType.RadarFilledStacked
         mRMGraph2dRadar.Items.Add(mRLGraph2dRadar)
         mRMGraph2dRadar.Items.Add(mRBGraph2dRadar)
         mRMGraph2dRadar.Items.Add(mRBGraph2dRadarMarkers)

@@ -119,6 +119,60 @@ Partial Public Class PowerPanels
         End Select
 
     End Sub
+    Private Sub CreateAreaGraphElements()
+
+        ' Same create-once guard. Because handlers are attached only inside it, each button keeps
+        ' a single Click handler.
+        If RMGraphTypeArea.Items.Count > 0 Then
+            Exit Sub
+        End If
+
+        Me.RLGraph2dArea = New C1.Win.C1Ribbon.RibbonLabel
+        Me.RBGraph2dAreaClustered = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBGraph2dAreaStacked = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBGraph2dArea100Percent = New C1.Win.C1Ribbon.RibbonButton
+        Me.RLGraph3dArea = New C1.Win.C1Ribbon.RibbonLabel
+        Me.RBGraph3dAreaClustered = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBGraph3dAreaStacked = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBGraph3dArea100Percent = New C1.Win.C1Ribbon.RibbonButton
+
+        ' Items are added before Name, Text and ToolTip are set. The menu holds these same
+        ' objects, so the later settings still show.
+        RMGraphTypeArea.Items.Add(Me.RLGraph2dArea)
+        RMGraphTypeArea.Items.Add(Me.RBGraph2dAreaClustered)
+        RMGraphTypeArea.Items.Add(Me.RBGraph2dAreaStacked)
+        RMGraphTypeArea.Items.Add(Me.RBGraph2dArea100Percent)
+        RMGraphTypeArea.Items.Add(Me.RLGraph3dArea)
+        RMGraphTypeArea.Items.Add(Me.RBGraph3dAreaClustered)
+        RMGraphTypeArea.Items.Add(Me.RBGraph3dAreaStacked)
+        RMGraphTypeArea.Items.Add(Me.RBGraph3dArea100Percent)
+
+        Me.RLGraph2dArea.Name = "RLGraph2dArea"
+        Me.RLGraph2dArea.Text = "2D Area"
+        Me.RBGraph2dAreaClustered.Name = "RBGraph2dAreaClustered"
+        Me.RBGraph2dAreaClustered.ToolTip = "Clustered Area"
+        Me.RBGraph2dAreaStacked.Name = "RBGraph2dArearStacked"
+        Me.RBGraph2dAreaStacked.ToolTip = "Stacked Area"
+        Me.RBGraph2dArea100Percent.Name = "RBGraph2dArea100Percent"
+        Me.RBGraph2dArea100Percent.ToolTip = "100% Area"
+        Me.RLGraph3dArea.Name = "RLGraph3dArea"
+        Me.RLGraph3dArea.Text = "3D Area"
+        Me.RBGraph3dAreaClustered.Name = "RBGraph3dAreaClustered"
+        Me.RBGraph3dAreaClustered.ToolTip = "3-D Clustered Area"
+        Me.RBGraph3dAreaStacked.Name = "RBGraph3dArearStacked"
+        Me.RBGraph3dAreaStacked.ToolTip = "Stacked Area in 3-D"
+        Me.RBGraph3dArea100Percent.Name = "RBGraph3dArea100Percent"
+        Me.RBGraph3dArea100Percent.ToolTip = "100% Area in 3-D"
+
+        ' All six area buttons share one handler. The two labels are left without one.
+        AddHandler Me.RBGraph2dAreaClustered.Click, AddressOf OnGraphTypeArea
+        AddHandler Me.RBGraph2dAreaStacked.Click, AddressOf OnGraphTypeArea
+        AddHandler Me.RBGraph2dArea100Percent.Click, AddressOf OnGraphTypeArea
+        AddHandler Me.RBGraph3dAreaClustered.Click, AddressOf OnGraphTypeArea
+        AddHandler Me.RBGraph3dAreaStacked.Click, AddressOf OnGraphTypeArea
+        AddHandler Me.RBGraph3dArea100Percent.Click, AddressOf OnGraphTypeArea
+
+    End Sub
 #End Region
 
 End Class

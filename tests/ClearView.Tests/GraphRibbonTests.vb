@@ -10,7 +10,8 @@ Imports Xunit
 ''' <summary>
 ''' The main window's chart ribbon: the Pivot Graph 2D menu (PreparePivotGraph2dMenus, from InitialiseRibbon) charts a
 ''' measure of the report's pivot table in a new panel, and the Graph tab's chart type buttons (CreatePieGraphElements,
-''' from the window's constructor) change that graph's type.
+''' CreateColumnGraphElements and the other type builders, from the window's constructor) change that graph's type; the
+''' Pivot Graph 3D menu and the 3D type toggles do the same for a 3D graph.
 ''' </summary>
 Public Class GraphRibbonTests
     Inherits SampleWindowTests
@@ -44,7 +45,7 @@ Public Class GraphRibbonTests
     End Function
 
     <Fact>
-    Public Sub APieButtonMakesTheChartedMeasuresGraphAPie()
+    Public Sub ThePieAndColumnButtonsChangeTheChartedMeasuresGraphType()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         Dim MyGraphMenu As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D")
         Assert.Null(mvarWindow.PivotGraph)
@@ -60,6 +61,30 @@ Public Class GraphRibbonTests
         RibbonItem(Of RibbonButton)(MyPieMenu.Items.Cast(Of RibbonItem)(), "RBGraph2DPie").PerformClick()
 
         Assert.Equal(Graph2dType.Pie2D, MyGraph.Graph2dType)
+
+        Dim MyColumnMenu As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "GraphType2DColumn")
+        RibbonItem(Of RibbonButton)(MyColumnMenu.Items.Cast(Of RibbonItem)(), "RBGraph3dColumnClustered").PerformClick()
+
+        Assert.Equal(Graph2dType.Column3DClustered, MyGraph.Graph2dType)
+    End Sub
+
+    <Fact>
+    Public Sub TheSurfaceToggleMakesTheChartedMeasures3DGraphASurface()
+        Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
+        Dim MyGraphMenu As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph3D")
+
+        MyGraphMenu.Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Application.DoEvents()
+
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph3D = mvarWindow.PivotGraph3D
+        Assert.NotNull(MyGraph)
+        Assert.NotEqual(C1.Win.C1Chart3D.Chart3DTypeEnum.Surface, MyGraph.Chart3D.ChartGroups.ChartType)
+        Dim MySurface As RibbonToggleButton = RibbonItem(Of RibbonToggleButton)(GroupItems(MyRibbon), "RBGraph3DTypeSurface")
+
+        MySurface.PerformClick()
+
+        Assert.Equal(C1.Win.C1Chart3D.Chart3DTypeEnum.Surface, MyGraph.Chart3D.ChartGroups.ChartType)
+        Assert.True(MySurface.Checked)
     End Sub
 
 End Class
