@@ -50,7 +50,7 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub SetDistributionButtons()
         Dim MyEnabled As Boolean = RSBDistributionSelected.Tag IsNot Nothing
-        DistributionExplorer.Enabled = MyEnabled
+        If mvarDistributionExplorer IsNot Nothing Then mvarDistributionExplorer.Enabled = MyEnabled
         RBDistributionCheckAll.Enabled = MyEnabled
         RBDistributionUnCheckAll.Enabled = MyEnabled
         RBDistributionRun.Enabled = MyEnabled
