@@ -55,4 +55,62 @@ Public Class TableStyleRibbonTests
         Assert.Equal(Color.FromArgb(33, 89, 104).ToArgb(), MyTable.GetCellStyle(MyRow, MyColumn).ForeColor.ToArgb())
     End Sub
 
+    ''' <summary>An item of the Styles tab's group by name, in the group or in its tool bars and menus.</summary>
+    Private Function StylesItem(Of T As RibbonItem)(ByVal MyGroup As String, ByVal MyName As String) As T
+        Dim MyItems As New List(Of RibbonItem)(StylesGroup(MyGroup).Items.Cast(Of RibbonItem)())
+        Dim MyIndex As Integer = 0
+        While MyIndex < MyItems.Count
+            If TypeOf MyItems(MyIndex) Is RibbonItemContainer Then MyItems.AddRange(CType(MyItems(MyIndex), RibbonItemContainer).Items.Cast(Of RibbonItem)())
+            If TypeOf MyItems(MyIndex) Is RibbonDropDownBase Then MyItems.AddRange(CType(MyItems(MyIndex), RibbonDropDownBase).Items.Cast(Of RibbonItem)())
+            MyIndex += 1
+        End While
+        Return MyItems.OfType(Of T)().Single(Function(i) i.Name = MyName)
+    End Function
+
+    <Fact>
+    Public Sub TheFontAndBorderOfTheSelectedFieldRestyleItsCells()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteSampleReport()
+        mvarWindow.InitialiseRibbon()
+        Dim MyRow As Integer = MyTable.Rows.Fixed
+        Dim MyColumn As Integer = MyTable.Cols.Fixed
+        Dim MyBold As RibbonToggleButton = StylesItem(Of RibbonToggleButton)("RGFont", "RBBold")
+
+        StylesItem(Of RibbonButton)("RGSelectedField", "RBStlyeAxisRow").PerformClick()
+        MyBold.Checked = True
+        MyBold.PerformClick()
+        StylesItem(Of RibbonToggleButton)("RGBorder", "RBBorderDouble").PerformClick()
+
+        Assert.True(MyTable.GetCellStyle(MyRow, 0).Font.Bold)
+        Assert.Equal(C1.Win.C1FlexGrid.BorderStyleEnum.Double, MyTable.GetCellStyle(MyRow, 0).Border.Style)
+        Assert.True(StylesItem(Of RibbonToggleButton)("RGBorder", "RBBorderDouble").Checked)
+        Assert.False(MyTable.GetCellStyle(0, MyColumn).Font.Bold)
+        Assert.False(MyTable.GetCellStyle(MyRow, MyColumn).Font.Bold)
+        Assert.NotEqual(C1.Win.C1FlexGrid.BorderStyleEnum.Double, MyTable.GetCellStyle(MyRow, MyColumn).Border.Style)
+    End Sub
+
+    <Fact>
+    Public Sub APartPickedInTheMoreDialogIsTheOneTheFontRestyles()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteSampleReport()
+        mvarWindow.InitialiseRibbon()
+        Dim MyBold As RibbonToggleButton = StylesItem(Of RibbonToggleButton)("RGFont", "RBBold")
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As DialogSelectPivotStyle = Application.OpenForms.OfType(Of DialogSelectPivotStyle)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     Dim MyTree As TreeView = FindAll(Of TreeView)(MyDialog).Single()
+                                     Dim MyNode As TreeNode = MyTree.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Data Cells")
+                                     GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTree, {New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Left, 1, 0, 0)})
+                                     FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                 End Sub
+        MyTimer.Start()
+
+        StylesItem(Of RibbonButton)("RGSelectedField", "RBStlyeMore").PerformClick()
+        MyBold.Checked = True
+        MyBold.PerformClick()
+
+        Assert.True(MyTable.GetCellStyle(MyTable.Rows.Fixed, MyTable.Cols.Fixed).Font.Bold)
+        Assert.False(MyTable.GetCellStyle(MyTable.Rows.Fixed, 0).Font.Bold)
+    End Sub
+
 End Class
