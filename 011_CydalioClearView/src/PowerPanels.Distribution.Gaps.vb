@@ -39,19 +39,15 @@ Partial Public Class PowerPanels
     ''' <summary>
     ''' The explorer items of the selected measure group show the distribution explorer: the group
     ''' and the explorer's items open its Ranges page (Range Data its second page) with the ranges
-    ''' of the chosen distribution; Select All and UnCheck All check or clear every range there.
+    ''' of the chosen distribution; Select All and UnCheck All then check or clear every range there.
     ''' </summary>
     Private Sub OnDistributionExplorer(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         If MySender Is Nothing Then Exit Sub
         Me.OnRBDistributionExplorer(Nothing, System.EventArgs.Empty)
         Me.DistributionExplorer.TabMain.SelectedPageIndex = If(MySender Is Me.RBDistributionShowRangeData, 1, 0)
-        If MySender Is Me.RBDistributionCheckAll Then
-            Me.DistributionExplorer.OnRBCheckAll()
-        ElseIf MySender Is Me.RBDistributionUnCheckAll Then
-            Me.DistributionExplorer.OnRBUncheckAll()
-        Else
-            Me.DistributionExplorer.LoadRanges()
-        End If
+        Me.DistributionExplorer.LoadRanges()
+        If MySender Is Me.RBDistributionCheckAll Then Me.DistributionExplorer.OnRBCheckAll()
+        If MySender Is Me.RBDistributionUnCheckAll Then Me.DistributionExplorer.OnRBUncheckAll()
         Me.DistributionExplorer.Refresh()
     End Sub
 

@@ -11,7 +11,8 @@ Imports Xunit
 ''' the window's constructor), shown with the report's pivot table: its measure button picks the report's measure in the measure dialog, Run colours that
 ''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
 ''' into that many ranges and colours the cells again; its Reference Point group's Median splits the ranges at the median;
-''' the chosen measure's Remove item takes the colours off again.
+''' Select All and UnCheck All select every range in the distribution explorer or none; the chosen measure's Remove item
+''' takes the colours off again.
 ''' </summary>
 Public Class DistributionRibbonTests
     Inherits SampleWindowTests
@@ -76,6 +77,27 @@ Public Class DistributionRibbonTests
         Assert.Equal("(none)", MySelected.Text)
         Assert.Null(mvarWindow.DistributionAnalysis)
         Assert.Empty(MySelected.Items.OfType(Of C1.Win.C1Ribbon.RibbonMenu)())
+    End Sub
+
+    <Fact>
+    Public Sub SelectAllAndUnCheckAllSelectEveryRangeInTheExplorerOrNone()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+        Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
+        Assert.Equal(0, MyAnalysis.Cells)
+
+        MyItems.Single(Function(i) i.Name = "RBDistributionCheckAll").PerformClick()
+
+        Assert.True(mvarWindow.DistributionExplorer.Visible)
+        Assert.All(MyAnalysis.Ranges, Sub(r) Assert.True(r.IsSelected))
+        Assert.Equal(MyTable.Rows.Count - MyTable.Rows.Fixed, MyAnalysis.Cells)
+
+        MyItems.Single(Function(i) i.Name = "RBDistributionUnCheckAll").PerformClick()
+
+        Assert.All(MyAnalysis.Ranges, Sub(r) Assert.False(r.IsSelected))
+        Assert.Equal(0, MyAnalysis.Cells)
     End Sub
 
     Private Function ExecuteMonthlyQuantities() As Cydalio.Win.OLAP.PivotTable
