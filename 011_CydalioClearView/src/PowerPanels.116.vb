@@ -279,6 +279,8 @@ Partial Public Class PowerPanels
         Me.CreateLineGraphElements()
         Me.CreateAreaGraphElements()
         Me.CreateOtherGraphElements()
+        Me.CreateLegendMenus()
+        Me.CreateGridLineMenus()
 
         mvarCmdArgs = MyCmdArgs
 

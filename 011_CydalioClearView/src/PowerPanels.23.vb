@@ -91,7 +91,7 @@ Partial Public Class PowerPanels
     ''' Applies the horizontal-axis gridline choice picked by the sender to the current pivot
     ''' graph, then updates the four toggles to match the chart.
     ''' </summary>
-    Private Sub OnRTBGridLinesAxisX(MySender As Object, e As System.EventArgs)
+    Private Sub OnRTBGridLinesAxisX(MySender As Object, e As System.EventArgs) Handles RTBGridLinesAxisXNone.Click, RTBGridLinesAxisXMajor.Click, RTBGridLinesAxisXMinor.Click, RTBGridLinesAxisXBoth.Click
         ' With no current graph, or a hidden one, nothing is changed and the toggles keep
         ' their state.
         Dim MyPivotGraph As PivotGraph = CType(Me.PivotGraph, PivotGraph)

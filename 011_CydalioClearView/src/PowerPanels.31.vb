@@ -27,6 +27,62 @@ Partial Public Class PowerPanels
 
 #Region " Legend Style "
 
+    ''' <summary>
+    ''' Handles all five orientation buttons, not just Auto. A Nothing sender leaves both the
+    ''' chart and the check marks unchanged.
+    ''' </summary>
+    Private Sub OnLegendOrientationAuto(ByVal MySender As Object, ByVal e As System.EventArgs) Handles RTBLegendOrientationAuto.Click, RTBLegendOrientationVertical.Click, RTBLegendOrientationHorizontalVariable.Click, RTBLegendOrientationHorizontal.Click, RTBLegendOrientationVerticalVariable.Click
+        If MySender Is Nothing Then
+            Exit Sub
+        End If
+
+        ' CType gives Nothing only when no control is returned. A control of another type
+        ' raises InvalidCastException, so the check below does not catch it.
+        Dim graph As PivotGraph = CType(Me.PivotGraph, PivotGraph)
+        If graph Is Nothing Then
+            Exit Sub
+        End If
+
+        ' Every check is cleared first. The checked button is then taken from the chart's
+        ' orientation after assignment, so the ribbon shows what the legend actually holds.
+        RTBLegendOrientationAuto.Checked = False
+        RTBLegendOrientationVertical.Checked = False
+        RTBLegendOrientationHorizontalVariable.Checked = False
+        RTBLegendOrientationHorizontal.Checked = False
+        RTBLegendOrientationVerticalVariable.Checked = False
+
+        ' If the sender is none of the five buttons, the orientation is left as it was. The
+        ' second Select then restores the matching check.
+        Select Case True
+            Case MySender Is RTBLegendOrientationAuto
+                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Auto
+            Case MySender Is RTBLegendOrientationVertical
+                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Vertical
+            Case MySender Is RTBLegendOrientationHorizontalVariable
+                ' Values 3 and 4 are cast from integers. They must match the casts in the
+                ' Select below, or no button ends up checked.
+                graph.Legend.Orientation = CType(3, C1.Win.C1Chart.LegendOrientationEnum)
+            Case MySender Is RTBLegendOrientationHorizontal
+                graph.Legend.Orientation = C1.Win.C1Chart.LegendOrientationEnum.Horizontal
+            Case MySender Is RTBLegendOrientationVerticalVariable
+                graph.Legend.Orientation = CType(4, C1.Win.C1Chart.LegendOrientationEnum)
+        End Select
+
+        ' If the orientation is none of these five values, every button stays unchecked.
+        Select Case graph.Legend.Orientation
+            Case C1.Win.C1Chart.LegendOrientationEnum.Auto
+                RTBLegendOrientationAuto.Checked = True
+            Case C1.Win.C1Chart.LegendOrientationEnum.Horizontal
+                RTBLegendOrientationHorizontal.Checked = True
+            Case C1.Win.C1Chart.LegendOrientationEnum.Vertical
+                RTBLegendOrientationVertical.Checked = True
+            Case CType(3, C1.Win.C1Chart.LegendOrientationEnum)
+                RTBLegendOrientationHorizontalVariable.Checked = True
+            Case CType(4, C1.Win.C1Chart.LegendOrientationEnum)
+                RTBLegendOrientationVerticalVariable.Checked = True
+        End Select
+    End Sub
+
 
 
 #End Region

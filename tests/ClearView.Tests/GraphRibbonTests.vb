@@ -87,4 +87,24 @@ Public Class GraphRibbonTests
         Assert.True(MySurface.Checked)
     End Sub
 
+    <Fact>
+    Public Sub TheLegendAndGridlineMenusShowAndHideTheGraphsLegendAndGridlines()
+        Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
+        RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Application.DoEvents()
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
+        Dim MyLegendShown As Boolean = MyGraph.Legend.Visible
+        Dim MyLegends As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphLegends")
+        Dim MyGridLinesY As RibbonMenu = RibbonItem(Of RibbonMenu)(RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphGridLines").Items.Cast(Of RibbonItem)(), "RMGrildLinesY")
+        Dim MyYToggles As RibbonToggleGroup = MyGridLinesY.Items.OfType(Of RibbonToggleGroup)().Single()
+
+        RibbonItem(Of RibbonToggleButton)(MyLegends.Items.Cast(Of RibbonItem)(), "RTBLegendVisible").PerformClick()
+        RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYMajor").PerformClick()
+
+        Assert.Equal(Not MyLegendShown, MyGraph.Legend.Visible)
+        Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
+        Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
+        Assert.False(RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYNone").Pressed)
+    End Sub
+
 End Class
