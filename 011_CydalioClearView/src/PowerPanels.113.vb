@@ -52,7 +52,7 @@ Partial Public Class PowerPanels
                 MyCellRange = CType(MyData, CellRange)
 
                 If MyCellRange.IsSingleCell AndAlso MyCellRange.Style IsNot Nothing Then
-                    ShowCellStyle(MyCellRange.Style)
+                    ResetStyle(MyCellRange.Style)
                 End If
 
             Case MyData.GetType() Is GetType(PivotRange)

@@ -3,29 +3,6 @@ Imports C1.Win.C1FlexGrid
 Partial Public Class PowerPanels
 
     ''' <summary>
-    ''' Shows a selected cell's style in the ribbon's font and colour controls (OnTableCellSelected).
-    ''' mvarStyleFieldChanged is set meanwhile, so the change handlers do not write it back.
-    ''' </summary>
-    Private Sub ShowCellStyle(ByVal MyStyle As CellStyle)
-        If MyStyle Is Nothing Then Exit Sub
-        mvarStyleFieldChanged = True
-        Try
-            RCBFontNames.Text = MyStyle.Font.Name
-            RCBFontSize.Text = CStr(CInt(MyStyle.Font.Size))
-            RBBold.Checked = MyStyle.Font.Bold
-            RBItalic.Checked = MyStyle.Font.Italic
-            RBUnderline.Checked = MyStyle.Font.Underline
-            RBBackColor.Color = MyStyle.BackColor
-            RBForeColor.Color = MyStyle.ForeColor
-            RTBTextEffectFlat.Checked = (MyStyle.TextEffect = TextEffectEnum.Flat)
-            RTBTextEffectInset.Checked = (MyStyle.TextEffect = TextEffectEnum.Inset)
-            RTBTextEffectRaised.Checked = (MyStyle.TextEffect = TextEffectEnum.Raised)
-        Catch ex As Exception
-        End Try
-        mvarStyleFieldChanged = False
-    End Sub
-
-    ''' <summary>
     ''' The current panel's content control when it takes pivot table styles, else Nothing.
     ''' </summary>
     Private ReadOnly Property ActivePivotTableControl As Object

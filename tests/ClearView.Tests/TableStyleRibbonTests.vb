@@ -113,4 +113,43 @@ Public Class TableStyleRibbonTests
         Assert.False(MyTable.GetCellStyle(MyTable.Rows.Fixed, 0).Font.Bold)
     End Sub
 
+    ''' <summary>Answers the next dialog of the type that opens, once it shows.</summary>
+    Private Sub WhenShown(Of T As Form)(ByVal MyAnswer As Action(Of T))
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     MyAnswer(MyDialog)
+                                     FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                 End Sub
+        MyTimer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub ASavedTableStyleLoadsBackOverAnother()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteSampleReport()
+        Dim MyName As String = "Test " & Guid.NewGuid.ToString("N")
+        Dim MyGallery As RibbonGallery = StylesGroup("RGTableStyles").Items.OfType(Of RibbonGallery)().Single()
+        Try
+            MyGallery.Items.Cast(Of RibbonItem)().Single(Function(i) i.Name = "RGT_TableStyle3").PerformClick()
+            WhenShown(Of DialogSavePivotStyle)(Sub(d) FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(d).Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(i) i.Name = "txtName").Text = MyName)
+            StylesItem(Of RibbonButton)("RGTableStyles", "RBTableStyleSave").PerformClick()
+            MyGallery.Items.Cast(Of RibbonItem)().Single(Function(i) i.Name = "RGT_TableStyle5").PerformClick()
+            Assert.Equal(Color.DarkOrange.ToArgb(), MyTable.GetCellStyle(MyTable.Rows.Fixed, 0).BackColor.ToArgb())
+
+            WhenShown(Of DialogLoadPivotStyle)(Sub(d)
+                                                   Dim MyList As ListView = FindAll(Of ListView)(d).Single()
+                                                   Dim MyBounds As Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = MyName).Bounds
+                                                   GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyList, {New MouseEventArgs(MouseButtons.Left, 1, MyBounds.Left + 2, MyBounds.Top + 2, 0)})
+                                               End Sub)
+            StylesItem(Of RibbonButton)("RGTableStyles", "RBTableStyleLoad").PerformClick()
+
+            Assert.Equal(Color.Teal.ToArgb(), MyTable.GetCellStyle(MyTable.Rows.Fixed, 0).BackColor.ToArgb())
+            Assert.Equal(Color.FromArgb(33, 89, 104).ToArgb(), MyTable.GetCellStyle(MyTable.Rows.Fixed, MyTable.Cols.Fixed).ForeColor.ToArgb())
+        Finally
+            mvarWindow.SolutionClient.UnRegisterPivotStyle(MyName)
+        End Try
+    End Sub
+
 End Class
