@@ -11,9 +11,8 @@ Partial Public Class PowerPanels
     ''' the buttons by it, so there is nothing to run yet whatever MyRunDistrbution says.
     ''' </summary>
     Friend Sub PrepareDistibutionMenus(ByVal MyRunDistrbution As Boolean)
-        mvarFirstPass = True
         If Me.RGDistributionSelectedMeasure.Items.Count = 0 Then
-            Me.RSBDistributionSelected = New RibbonSplitButton With {.Name = "RBDistributionSelected", .Text = "(none)"}
+            Me.RSBDistributionSelected = New RibbonSplitButton With {.Name = "RBDistributionSelected"}
             Me.RBDistributionCheckAll = New RibbonButton("Select All") With {.Name = "RBDistributionCheckAll"}
             Me.RBDistributionUnCheckAll = New RibbonButton("UnCheck All") With {.Name = "RBDistributionUnCheckAll"}
             Me.RBDistributionRun = New RibbonButton("Run") With {.Name = "RBDistributionRun"}
@@ -30,7 +29,6 @@ Partial Public Class PowerPanels
             Next
             AddHandler Me.RBDistributionRun.Click, AddressOf Me.OnDistributionRun
         End If
-        mvarFirstPass = False
         Me.RSBDistributionSelected.Tag = Nothing
         Me.RSBDistributionSelected.Text = "(none)"
         Me.SetDistributionButtons()
