@@ -16,7 +16,7 @@ Partial Public Class PowerPanels
         ' non-empty layout group means the whole menu exists. Running the body twice would
         ' duplicate every control and attach OnSparklineClick a second time, so one click
         ' would run the handler twice.
-        If Me.RTGSparklineLayout.Items.Count > 0 Then Return
+        If Me.RGSparklinePivotTable.Items.Count > 0 Then Return
 
         'Position and series
         Me.RTBSparklineLeft = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -39,13 +39,13 @@ Partial Public Class PowerPanels
         ' entries are added here, so the combo starts empty.
         Me.RCBSparklineSeries.DropDownStyle = C1.Win.C1Ribbon.RibbonComboBoxStyle.DropDownList
 
-        Me.RTGSparklineLayout.Items.Add(Me.RTBSparklineLeft)
-        Me.RTGSparklineLayout.Items.Add(Me.RTBSparklineRight)
-        Me.RTGSparklineLayout.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineLayout.Items.Add(Me.RTBSparklineTop)
-        Me.RTGSparklineLayout.Items.Add(Me.RTBSparklineBottom)
-        Me.RTGSparklineLayout.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineLayout.Items.Add(Me.RCBSparklineSeries)
+        Me.RGSparklinePivotTable.Items.Add(Me.RTBSparklineLeft)
+        Me.RGSparklinePivotTable.Items.Add(Me.RTBSparklineRight)
+        Me.RGSparklinePivotTable.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklinePivotTable.Items.Add(Me.RTBSparklineTop)
+        Me.RGSparklinePivotTable.Items.Add(Me.RTBSparklineBottom)
+        Me.RGSparklinePivotTable.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklinePivotTable.Items.Add(Me.RCBSparklineSeries)
 
         'Data and rank
         Me.RTBSparklineRankBehaviour = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -63,11 +63,11 @@ Partial Public Class PowerPanels
         Me.RTBSparklineDataBehaviour.Name = "RTBSparklineDataBehaviour"
         Me.RTBSparklineDataTrend.Name = "RTBSparklineDataTrend"
 
-        Me.RTGSparklineData.Items.Add(Me.RTBSparklineRankBehaviour)
-        Me.RTGSparklineData.Items.Add(Me.RTBSparklineRankTrend)
-        Me.RTGSparklineData.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
-        Me.RTGSparklineData.Items.Add(Me.RTBSparklineDataBehaviour)
-        Me.RTGSparklineData.Items.Add(Me.RTBSparklineDataTrend)
+        Me.RGSparklineRankTrend.Items.Add(Me.RTBSparklineRankBehaviour)
+        Me.RGSparklineRankTrend.Items.Add(Me.RTBSparklineRankTrend)
+        Me.RGSparklineRankTrend.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RGSparklineRankTrend.Items.Add(Me.RTBSparklineDataBehaviour)
+        Me.RGSparklineRankTrend.Items.Add(Me.RTBSparklineDataTrend)
 
         'Types
         Me.RTBSparklineTypeLine = New C1.Win.C1Ribbon.RibbonToggleButton
@@ -197,7 +197,7 @@ Partial Public Class PowerPanels
         button.Tag = Cydalio.Win.OLAP.SparklineColors.Negative
         Me.RCBSparklineColors.Items.Add(button)
 
-        Me.RTGSparklineStyle.Items.Add(Me.RCBSparklineColors)
+        Me.RGSparklineColors.Items.Add(Me.RCBSparklineColors)
 
         Me.RCBSparklineColor = New C1.Win.C1Ribbon.RibbonColorPicker
         ' The picker starts from the current SparklineSettings colour, so SparklineSettings
@@ -205,7 +205,7 @@ Partial Public Class PowerPanels
         Me.RCBSparklineColor.Color = Me.SparklineSettings.Color
         Me.RCBSparklineColor.Name = "RCBSparklineColor"
         Me.RCBSparklineColor.Text = ""
-        Me.RTGSparklineStyle.Items.Add(Me.RCBSparklineColor)
+        Me.RGSparklineColors.Items.Add(Me.RCBSparklineColor)
 
         'Handlers
         AddHandler Me.RTBSparklineLeft.Click, New System.EventHandler(AddressOf Me.OnSparklineClick)

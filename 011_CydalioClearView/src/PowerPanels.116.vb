@@ -272,6 +272,7 @@ Partial Public Class PowerPanels
         Me.PrepareBorderStyles()
         Me.PreparePivotTableStyleMenus()
         Me.PrepareInsertFunctionMenus()
+        Me.CreateSparklinesMenu()
         Me.CreatePieGraphElements()
         Me.CreateScatterGraphElements()
         Me.CreateBarGraphElements()

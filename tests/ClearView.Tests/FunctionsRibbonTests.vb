@@ -9,7 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' The main window's insert-function menus (PrepareInsertFunctionMenus, from the window's constructor): a function's
 ''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off;
-''' the sparklines button adds a line whose cells draw each data row's values.
+''' the sparklines button adds a line whose cells draw each data row's values, and the Sparkline tab (CreateSparklinesMenu)
+''' sets how that side's sparkline draws.
 ''' </summary>
 Public Class FunctionsRibbonTests
     Inherits SampleWindowTests
@@ -40,6 +41,12 @@ Public Class FunctionsRibbonTests
         Return MySplit.Items.OfType(Of C1.Win.C1Ribbon.RibbonToggleButton)().Single(Function(i) MyMode.Equals(i.Tag))
     End Function
 
+    ''' <summary>A user's click: the toggle changes its state, then raises Click.</summary>
+    Private Shared Sub Toggle(ByVal MyButton As C1.Win.C1Ribbon.RibbonToggleButton)
+        MyButton.Pressed = Not MyButton.Pressed
+        MyButton.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub TheSumsRightButtonAddsAColumnOfEachRowsSumAndASecondClickTakesItOff()
         Dim MyTable As PivotTable = OpenTable()
@@ -48,7 +55,7 @@ Public Class FunctionsRibbonTests
         Assert.Equal(2, MyColumns.Length)
         Dim MyButton As C1.Win.C1Ribbon.RibbonToggleButton = FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SumsRight)
 
-        MyButton.PerformClick()
+        Toggle(MyButton)
 
         Dim MySums As Integer = MyTable.Cols.Count - 1
         Assert.Equal(MyColumns.Length + MyTable.Cols.Fixed + 1, MyTable.Cols.Count)
@@ -57,7 +64,7 @@ Public Class FunctionsRibbonTests
             Assert.Equal(MyColumns.Sum(Function(c) CDbl(MyTable.GetCellValue(MyRow, c))), CDbl(MyTable(MyRow, MySums)), 6)
         Next
 
-        MyButton.PerformClick()
+        Toggle(MyButton)
 
         Assert.Equal(MyColumns.Length + MyTable.Cols.Fixed, MyTable.Cols.Count)
         Assert.Empty(MyTable.CalculatedRowCols)
@@ -69,7 +76,7 @@ Public Class FunctionsRibbonTests
         Dim MyColumns As Integer() = Enumerable.Range(MyTable.Cols.Fixed, MyTable.Cols.Count - MyTable.Cols.Fixed).ToArray()
         Dim MyRow As Integer = MyTable.Rows.Fixed
 
-        FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SparkLinesRight).PerformClick()
+        Toggle(FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SparkLinesRight))
 
         Dim MyLine As Integer = MyTable.Cols.Count - 1
         Assert.Equal(PivotShowMode.SparkLinesRight, CType(MyTable.Cols(MyLine).UserData, CalculatedRowCol).PivotShowMode)
@@ -82,6 +89,24 @@ Public Class FunctionsRibbonTests
             Dim MyLineColour As Integer = MyTable.SparklineGraph(SparklinePosition.Right, Nothing).SparkLineColor.ToArgb()
             Assert.Contains(MyLineColour, From x In Enumerable.Range(MyCell.Left, MyCell.Width) From y In Enumerable.Range(MyCell.Top, MyCell.Height) Select MyImage.GetPixel(x, y).ToArgb())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheSparklineTabSetsTheTypeAndAColourOfTheShownSidesSparkline()
+        Dim MyTable As PivotTable = OpenTable()
+        Toggle(FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SparkLinesRight))
+        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
+        Dim MyItems = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTSparkline").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)()).ToList()
+        Dim MyColours As C1.Win.C1Ribbon.RibbonComboBox = MyItems.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(Function(i) i.Items.Count > 0)
+        Dim MySparkline As SparklineInfo = MyTable.SparklineGraph(SparklinePosition.Right, Nothing)
+
+        Toggle(CType(MyItems.Single(Function(i) i.Name = "RTBSparklineTypeColumn"), C1.Win.C1Ribbon.RibbonToggleButton))
+        MyColours.SelectedItem = MyColours.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) SparklineColors.High.Equals(i.Tag))
+        CType(MyItems.Single(Function(i) i.Name = "RCBSparklineColor"), C1.Win.C1Ribbon.RibbonColorPicker).Color = Drawing.Color.Red
+
+        Assert.Equal(SparklineType.Column, MySparkline.Type)
+        Assert.Equal(Drawing.Color.Red.ToArgb(), MySparkline.HighColor.ToArgb())
+        Assert.Equal(SparklineType.Line, MyTable.SparklineGraph(SparklinePosition.Left, Nothing).Type)
     End Sub
 
 End Class
