@@ -42,14 +42,14 @@ Partial Public Class AdomdPivotTable
         Return Me.PivotData.PivotCellNotes.Item(MyRow, MyColumn)
     End Function
 
-    ''' <summary>After a note is added or edited: a cell with a note takes the note style.</summary>
+    ''' <summary>After a note is added or edited: a cell with a note takes the note style, one without the data cells' style.</summary>
     Private Sub RefreshCell(ByVal MyRow As Integer, ByVal MyColumn As Integer)
-        Me.SetCellStyle(MyRow, MyColumn, If(Me.HasCellNote(MyRow, MyColumn), Me.Styles.Add("DataStyleCellNote"), Nothing))
+        Me.SetCellStyle(MyRow, MyColumn, If(Me.HasCellNote(MyRow, MyColumn), Me.Styles.Add("DataStyleCellNote"), Me.Styles("DataStyle")))
     End Sub
 
-    ''' <summary>Before a note is removed: the cell loses the note style and a shown note is hidden.</summary>
+    ''' <summary>Before a note is removed: the cell takes the data cells' style again and a shown note is hidden.</summary>
     Private Sub ClearCellNote(ByVal MyRow As Integer, ByVal MyColumn As Integer)
-        Me.SetCellStyle(MyRow, MyColumn, CType(Nothing, C1.Win.C1FlexGrid.CellStyle))
+        Me.SetCellStyle(MyRow, MyColumn, Me.Styles("DataStyle"))
         If mvarCellNote IsNot Nothing Then mvarCellNote.Hide()
     End Sub
 
