@@ -282,6 +282,7 @@ Partial Public Class PowerPanels
         Me.CreateOtherGraphElements()
         Me.CreateLegendMenus()
         Me.CreateGridLineMenus()
+        Me.CreateDataLabelElements()
 
         mvarCmdArgs = MyCmdArgs
 

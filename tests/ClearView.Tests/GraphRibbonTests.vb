@@ -88,7 +88,7 @@ Public Class GraphRibbonTests
     End Sub
 
     <Fact>
-    Public Sub TheLegendAndGridlineMenusShowAndHideTheGraphsLegendAndGridlines()
+    Public Sub TheLegendGridlineAndDataLabelMenusShowTheGraphsLegendGridlinesAndLabels()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Application.DoEvents()
@@ -97,14 +97,18 @@ Public Class GraphRibbonTests
         Dim MyLegends As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphLegends")
         Dim MyGridLinesY As RibbonMenu = RibbonItem(Of RibbonMenu)(RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphGridLines").Items.Cast(Of RibbonItem)(), "RMGrildLinesY")
         Dim MyYToggles As RibbonToggleGroup = MyGridLinesY.Items.OfType(Of RibbonToggleGroup)().Single()
+        Dim MyNorth As RibbonToggleButton = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphDataLabels").Items.OfType(Of RibbonToggleButton)().Single(Function(i) i.Text = "North")
+        Assert.False(MyGraph.PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty.Enabled)
 
         RibbonItem(Of RibbonToggleButton)(MyLegends.Items.Cast(Of RibbonItem)(), "RTBLegendVisible").PerformClick()
         RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYMajor").PerformClick()
+        MyNorth.PerformClick()
 
         Assert.Equal(Not MyLegendShown, MyGraph.Legend.Visible)
         Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
         Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
         Assert.False(RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYNone").Pressed)
+        Assert.True(MyGraph.PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty.Enabled)
     End Sub
 
 End Class
