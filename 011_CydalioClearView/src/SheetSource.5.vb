@@ -172,6 +172,8 @@ Partial Public Class SheetSource
 
                     mvarCurrentPanel.Controls.Add(MyPivotGraph)
 
+                    MyPivotGraph.ExecuteQuery()
+
                     MyPivotGraph.Refresh()
 
                     SetReportLayout_Free()

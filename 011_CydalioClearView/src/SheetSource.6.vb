@@ -59,6 +59,7 @@ Partial Public Class SheetSource
             ' the table.
             mvarPivot.SetOwnerPanel(mvarCurrentPanel)
             mvarCurrentPanel.Controls.Add(mvarPivot)
+            mvarPivot.ExecuteQuery()
             mvarPivot.ResumeLayout()
             TraceSheetAction()
         End If

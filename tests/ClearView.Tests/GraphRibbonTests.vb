@@ -9,7 +9,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The main window's chart ribbon: the Pivot Graph 2D menu (PreparePivotGraph2dMenus, from InitialiseRibbon) charts a
-''' measure of the report's pivot table in a new panel, and the Graph tab's chart type buttons (CreatePieGraphElements,
+''' measure of the report's pivot table in a new panel, the graph holding its values, and the Graph tab's chart type buttons (CreatePieGraphElements,
 ''' CreateColumnGraphElements and the other type builders, from the window's constructor) change that graph's type; the
 ''' Pivot Graph 3D menu and the 3D type toggles do the same for a 3D graph.
 ''' </summary>
@@ -55,6 +55,7 @@ Public Class GraphRibbonTests
 
         Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
         Assert.NotNull(MyGraph)
+        Assert.NotEmpty(MyGraph.ChartGroups.Group0.ChartData.SeriesList.Cast(Of C1.Win.C1Chart.ChartDataSeries)())
         Assert.NotEqual(Graph2dType.Pie2D, MyGraph.Graph2dType)
         Dim MyPieMenu As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "GraphType2DPie")
 
@@ -78,6 +79,7 @@ Public Class GraphRibbonTests
 
         Dim MyGraph As Cydalio.Win.OLAP.PivotGraph3D = mvarWindow.PivotGraph3D
         Assert.NotNull(MyGraph)
+        Assert.NotNull(MyGraph.Chart3D.ChartGroups(0).ChartData.Set)
         Assert.NotEqual(C1.Win.C1Chart3D.Chart3DTypeEnum.Surface, MyGraph.Chart3D.ChartGroups.ChartType)
         Dim MySurface As RibbonToggleButton = RibbonItem(Of RibbonToggleButton)(GroupItems(MyRibbon), "RBGraph3DTypeSurface")
 
@@ -109,6 +111,7 @@ Public Class GraphRibbonTests
         Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
         Assert.False(RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYNone").Pressed)
         Assert.True(MyGraph.PivotGraphSetting.PivotGraphChartLabel.PivotGraphLabelProperty.Enabled)
+        Assert.NotEmpty(MyGraph.ChartLabels.LabelsCollection.Cast(Of C1.Win.C1Chart.Label)())
     End Sub
 
 End Class
