@@ -6,12 +6,15 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' An insert-function button (PrepareInsertFunctionMenus) shows, or on a second click takes off, the grid function
-    ''' of its Tag's show mode beside the current pivot table's data, sparklines included (PivotTable.ShowData).
+    ''' of its Tag's show mode beside the current pivot table's data, sparklines included (PivotTable.ShowData); shown
+    ''' sparklines are shown in the Sparkline tab (InitialiseSparklinesMenu, which the first commit's handler asked for as
+    ''' SetSparkline).
     ''' </summary>
     Private Sub OnInsertFunctionsAs(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim MyButton As RibbonToggleButton = TryCast(MySender, RibbonToggleButton)
         If MyButton Is Nothing OrElse Not TypeOf MyButton.Tag Is PivotShowMode OrElse Me.PivotTable Is Nothing Then Return
         Me.PivotTable.ShowData(CType(MyButton.Tag, PivotShowMode))
+        If MyButton.Pressed AndAlso MyButton.Tag.ToString().StartsWith("SparkLines") Then Me.InitialiseSparklinesMenu(Me.PivotTable, CType([Enum].Parse(GetType(SparklinePosition), MyButton.Tag.ToString().Substring("SparkLines".Length)), SparklinePosition))
     End Sub
 
     ''' <summary>What a table's new sparkline starts with: the colour of its series (a new SparklineInfo's).</summary>
@@ -22,21 +25,55 @@ Partial Public Class PowerPanels
     ''' <summary>The settings the Sparkline tab's colour picker starts from (CreateSparklinesMenu).</summary>
     Private ReadOnly SparklineSettings As New SparklineStartSettings()
 
+    ''' <summary>The Sparkline tab's side buttons, in SparklinePosition's order (Left, Right, Top, Bottom).</summary>
+    Private Function SparklineSideButtons() As RibbonToggleButton()
+        Return {RTBSparklineLeft, RTBSparklineRight, RTBSparklineTop, RTBSparklineBottom}
+    End Function
+
+    ''' <summary>The Sparkline tab's type buttons, each of the type at its place in SparklineTypes.</summary>
+    Private Function SparklineTypeButtons() As RibbonToggleButton()
+        Return {RTBSparklineTypeLine, RTBSparklineTypeColumn, RTBSparklineTypeWinloss, RTBSparklineTypeArea, RTBSparklineTypeScatter, RTBSparklineTypeTrendLine, RTBSparklineTypeTrendColumn}
+    End Function
+
+    Private Shared ReadOnly SparklineTypes As SparklineType() = {SparklineType.Line, SparklineType.Column, SparklineType.Winloss, SparklineType.Area, SparklineType.Points, SparklineType.TrendLine, SparklineType.TrendColumn}
+
     ''' <summary>
-    ''' A Sparkline tab control (CreateSparklinesMenu) sets the current pivot table's sparkline of the chosen side
-    ''' (a side button, which stays the only one pressed; else the first side whose insert-function sparklines are
-    ''' shown): a type button its type, a Show box its points or axis, the colour picker the colour of the part chosen
-    ''' in the colours list; a colours list entry shows its part's colour in the picker. The table draws it again.
+    ''' The Sparkline tab shows the table's sparkline of the side (an insert-function sparklines button's, a side button's):
+    ''' that side's button pressed alone, the sparkline's type pressed and its Show boxes checked.
+    ''' </summary>
+    Private Sub InitialiseSparklinesMenu(ByVal MySender As ISparklineInfo, ByVal MyPosition As SparklinePosition)
+        If MySender Is Nothing Then Return
+        Dim MySparkline As SparklineInfo = MySender.SparklineGraph(MyPosition, Nothing)
+        mvarStyleFieldChanged = True
+        For MyIndex As Integer = 0 To 3
+            SparklineSideButtons()(MyIndex).Pressed = (MyIndex = CInt(MyPosition))
+        Next
+        For MyIndex As Integer = 0 To SparklineTypes.Length - 1
+            SparklineTypeButtons()(MyIndex).Pressed = (MySparkline.Type = SparklineTypes(MyIndex))
+        Next
+        RTBSparklineShowHigh.Pressed = MySparkline.ShowHigh
+        RTBSparklineShowLow.Pressed = MySparkline.ShowLow
+        RTBSparklineShowNegative.Pressed = MySparkline.ShowNegative
+        RTBSparklineShowFirst.Pressed = MySparkline.ShowFirst
+        RTBSparklineShowLast.Pressed = MySparkline.ShowLast
+        RTBSparklineShowMarkers.Pressed = MySparkline.ShowMarkers
+        RTBSparklineShowAxis.Pressed = MySparkline.DrawAxisX
+        mvarStyleFieldChanged = False
+    End Sub
+
+    ''' <summary>
+    ''' A Sparkline tab control (CreateSparklinesMenu) sets the current pivot table's sparkline of its side (a side
+    ''' button's, else the pressed one's): a type button its type, a Show box its points or axis, the colour picker the
+    ''' colour of the part chosen in the colours list; a colours list entry shows its part's colour in the picker. The tab
+    ''' shows the sparkline again (InitialiseSparklinesMenu) and the table draws it again.
     ''' </summary>
     Private Sub OnSparklineClick(ByVal MySender As Object, ByVal e As System.EventArgs)
         If mvarStyleFieldChanged OrElse Me.PivotTable Is Nothing Then Return
-        Dim MySides As RibbonToggleButton() = {RTBSparklineLeft, RTBSparklineRight, RTBSparklineTop, RTBSparklineBottom}
-        If Array.IndexOf(MySides, MySender) >= 0 Then Array.ForEach(MySides, Sub(b) b.Pressed = b Is MySender)
-        Dim MySide As Integer = Array.FindIndex(MySides, Function(b) b.Pressed)
-        If MySide < 0 Then MySide = Math.Max(0, Array.FindIndex({RTBStaticFunctionsSparklinesLeft, RTBStaticFunctionsSparklinesRight, RTBStaticFunctionsSparklinesTop, RTBStaticFunctionsSparklinesBottom}, Function(b) b.Pressed))
+        Dim MySide As Integer = Array.IndexOf(SparklineSideButtons(), MySender)
+        If MySide < 0 Then MySide = Math.Max(0, Array.FindIndex(SparklineSideButtons(), Function(b) b.Pressed))
         Dim MySparkline As SparklineInfo = Me.PivotTable.SparklineGraph(CType(MySide, SparklinePosition), Nothing)
-        Dim MyType As Integer = Array.IndexOf({RTBSparklineTypeLine, RTBSparklineTypeColumn, RTBSparklineTypeWinloss, RTBSparklineTypeArea, RTBSparklineTypeScatter, RTBSparklineTypeTrendLine, RTBSparklineTypeTrendColumn}, MySender)
-        If MyType >= 0 Then MySparkline.Type = {SparklineType.Line, SparklineType.Column, SparklineType.Winloss, SparklineType.Area, SparklineType.Points, SparklineType.TrendLine, SparklineType.TrendColumn}(MyType)
+        Dim MyType As Integer = Array.IndexOf(SparklineTypeButtons(), MySender)
+        If MyType >= 0 Then MySparkline.Type = SparklineTypes(MyType)
         If MySender Is RTBSparklineShowHigh Then MySparkline.ShowHigh = RTBSparklineShowHigh.Pressed
         If MySender Is RTBSparklineShowLow Then MySparkline.ShowLow = RTBSparklineShowLow.Pressed
         If MySender Is RTBSparklineShowNegative Then MySparkline.ShowNegative = RTBSparklineShowNegative.Pressed
@@ -52,6 +89,7 @@ Partial Public Class PowerPanels
             If MySender Is RCBSparklineColor Then CallByName(MySparkline, MyProperty, CallType.Let, RCBSparklineColor.Color) Else RCBSparklineColor.Color = CType(CallByName(MySparkline, MyProperty, CallType.Get), Color)
             mvarStyleFieldChanged = False
         End If
+        Me.InitialiseSparklinesMenu(Me.PivotTable, CType(MySide, SparklinePosition))
         Me.PivotTable.Invalidate()
     End Sub
 

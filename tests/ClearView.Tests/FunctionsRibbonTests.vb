@@ -10,7 +10,7 @@ Imports Xunit
 ''' The main window's insert-function menus (PrepareInsertFunctionMenus, from the window's constructor): a function's
 ''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off;
 ''' the sparklines button adds a line whose cells draw each data row's values, and the Sparkline tab (CreateSparklinesMenu)
-''' sets how that side's sparkline draws.
+''' shows that side and sets how its sparkline draws.
 ''' </summary>
 Public Class FunctionsRibbonTests
     Inherits SampleWindowTests
@@ -92,19 +92,22 @@ Public Class FunctionsRibbonTests
     End Sub
 
     <Fact>
-    Public Sub TheSparklineTabSetsTheTypeAndAColourOfTheShownSidesSparkline()
+    Public Sub TheSparklineTabShowsTheShownSideAndSetsTheTypeAndAColourOfItsSparkline()
         Dim MyTable As PivotTable = OpenTable()
         Toggle(FunctionButton("RSBInsertFunctionsRight", PivotShowMode.SparkLinesRight))
         Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
         Dim MyItems = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTSparkline").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().SelectMany(Function(g) g.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)()).ToList()
         Dim MyColours As C1.Win.C1Ribbon.RibbonComboBox = MyItems.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(Function(i) i.Items.Count > 0)
         Dim MySparkline As SparklineInfo = MyTable.SparklineGraph(SparklinePosition.Right, Nothing)
+        Assert.Equal(New Boolean() {False, True, False, False}, MyItems.OfType(Of C1.Win.C1Ribbon.RibbonToggleButton)().Take(4).Select(Function(b) b.Pressed).ToArray())
 
         Toggle(CType(MyItems.Single(Function(i) i.Name = "RTBSparklineTypeColumn"), C1.Win.C1Ribbon.RibbonToggleButton))
         MyColours.SelectedItem = MyColours.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) SparklineColors.High.Equals(i.Tag))
         CType(MyItems.Single(Function(i) i.Name = "RCBSparklineColor"), C1.Win.C1Ribbon.RibbonColorPicker).Color = Drawing.Color.Red
 
         Assert.Equal(SparklineType.Column, MySparkline.Type)
+        Assert.True(CType(MyItems.Single(Function(i) i.Name = "RTBSparklineTypeColumn"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
+        Assert.False(CType(MyItems.Single(Function(i) i.Name = "RTBSparklineTypeLine"), C1.Win.C1Ribbon.RibbonToggleButton).Pressed)
         Assert.Equal(Drawing.Color.Red.ToArgb(), MySparkline.HighColor.ToArgb())
         Assert.Equal(SparklineType.Line, MyTable.SparklineGraph(SparklinePosition.Left, Nothing).Type)
     End Sub
