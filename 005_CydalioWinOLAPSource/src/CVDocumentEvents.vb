@@ -15,17 +15,18 @@ Public Enum CVDocumentEvents
     Completed
     Connected
     Connecting
-    DoneExecuting
     DrillEvent
     EndUpdate
     ExecuteDocument
     Executed
+    DoneExecuting = Executed
     ExecutedDocument
     Executing
     Failed
     Formatting
     InitialiseReportSheetLayout
     Initialized
+    Ready = Initialized
     Initializing
     InsertLegend
     Loaded
@@ -40,7 +41,6 @@ Public Enum CVDocumentEvents
     NewWindowsWindow
     OnNewWindowActivePanel
     ProduceLinkedGrids
-    Ready
     SelectedTabChanged
     SelectedTabChanging
     SelectionEvent
