@@ -49,12 +49,14 @@ Public Class GraphRibbonTests
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         Dim MyGraphMenu As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D")
         Assert.Null(mvarWindow.PivotGraph)
+        Assert.False(MyRibbon.ContextualTabGroups.Single(Function(g) g.Name = "RCTChart").Visible)
 
         MyGraphMenu.Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Application.DoEvents()
 
         Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
         Assert.NotNull(MyGraph)
+        Assert.True(MyRibbon.ContextualTabGroups.Single(Function(g) g.Name = "RCTChart").Visible)
         Assert.NotEmpty(MyGraph.ChartGroups.Group0.ChartData.SeriesList.Cast(Of C1.Win.C1Chart.ChartDataSeries)())
         Assert.NotEqual(Graph2dType.Pie2D, MyGraph.Graph2dType)
         Dim MyPieMenu As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "GraphType2DPie")
