@@ -148,7 +148,8 @@ Partial Public Class AdomdPivotTable
     ''' row levels' names in the corner, and each cell's formatted value where its row and column
     ''' meet. Each header cell keeps its member, and each data cell its cell, as the cell's user data;
     ''' header and data cells are drawn with the table's named styles (PrepareTableStyles), which the
-    ''' table styles restyle; the measures' exceptions then highlight their cells (as the left-out grid layout did).
+    ''' table styles restyle; the measures' exceptions then highlight their cells (as the left-out grid layout did), and a
+    ''' snapshot taken shows its comparison (DisplaySnapshotImage).
     ''' </summary>
     Private Sub DisplayCellSet()
         If mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
@@ -197,6 +198,7 @@ Partial Public Class AdomdPivotTable
                 Next
             Next
             Me.DisplayExceptions()
+            Me.DisplaySnapshotImage()
         Finally
             Me.EndUpdate()
         End Try

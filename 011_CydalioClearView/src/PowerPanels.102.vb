@@ -1,3 +1,4 @@
+' Left out (README): OnRibbonSimpleDisplay rests on another snapshot design (CurrentSheet.Snapshot.DisplaySimple, SimpleAnalysis, SimpleDisplay); the plain version stands in PowerPanels.Snapshot.Gaps.vb.
 Partial Public Class PowerPanels
   Inherits C1.Win.C1Ribbon.C1RibbonForm
   Implements Cydalio.Win.OLAP.IPivotTableEvents

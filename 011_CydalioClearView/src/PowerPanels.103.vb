@@ -1,3 +1,4 @@
+' Left out (README): OnRibbonItemClick rests on another snapshot design (CurrentSnapshot.Rendering, blades, RGSimpleColors/RGSimpleIcons); the plain version stands in PowerPanels.Snapshot.Gaps.vb.
 Imports C1.Win.C1Report
 Imports C1.C1Excel
 Imports Cydalio.Win.OLAP

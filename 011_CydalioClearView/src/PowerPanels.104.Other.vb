@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from PowerPanels.104.vb.
+' Left out (README): members resting on names of another design, moved line for line from PowerPanels.104.vb: ISparklineInfo (called by nothing that builds); OnSelectedColor and OnSimpleSelection (the snapshot ribbon's handlers, over another colour model: Normal/Accessible/Simple pairs), whose plain versions stand in PowerPanels.Snapshot.Gaps.vb.
 
 Imports VB = Microsoft.VisualBasic
 Imports System

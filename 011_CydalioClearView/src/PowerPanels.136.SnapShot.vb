@@ -10,7 +10,8 @@ Partial Public Class PowerPanels
 
 ' Moved out of PowerPanels.136.vb: the snapshot handler closes the page into a 'latest' tree node
 ' and saves a history (ClosePageToLatestNode, SaveHistory) that no file of this program holds; it
-' was written for another design and stays out of the build with its button's handler (README).
+' was written for another design and stays out of the build; the button's plain handler stands in
+' PowerPanels.Snapshot.Gaps.vb (README).
 
     Private Sub OnRBSnapShotNewWindow(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim objPage As IBaseDocument

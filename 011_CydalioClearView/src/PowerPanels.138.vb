@@ -198,6 +198,7 @@ Partial Public Class PowerPanels
         If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable
         Me.RCTSnapshot.Visible = MyHasTable
+        Me.InitialiseSnapshotMenus()
         Me.RCTSparkline.Visible = MyHasTable
         Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
         Me.RCTAnalysis.Visible = MyHasTable OrElse Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing

@@ -36,7 +36,7 @@ Partial Public Class PowerPanels
 		mvarSnapshotChanged = True
 
 		' Snapshot calculations and snapshot type
-		If RGSnapshotMenus.Items.Count = 0 Then
+		If RGSnapshotCalculations.Items.Count = 0 Then
 			' Each group is built only on the first call, while it is still empty. Later calls
 			' skip the block and only resync checks, visibility, colours and icons. The
 			' handlers are also attached only here, so repeated calls never add a second
@@ -61,7 +61,7 @@ Partial Public Class PowerPanels
 			lvarCalculationButton.Tag = SnapshotViews.Difference
 			RCBSimpleCalculations.Items.Add(lvarCalculationButton)
 			lvarCalculationButton = New RibbonButton("Difference In % (Current - Updated)/Current")
-			lvarCalculationButton.Tag = SnapshotViews.DifferenceInPercent
+			lvarCalculationButton.Tag = SnapshotViews.DifferencePercent
 			RCBSimpleCalculations.Items.Add(lvarCalculationButton)
 			lvarCalculationButton = New RibbonButton("Ratio (Current/Updated)")
 			lvarCalculationButton.Tag = SnapshotViews.Ratio
@@ -93,9 +93,9 @@ Partial Public Class PowerPanels
 			lvarCalculationLabel = New RibbonLabel("Show")
 			' Snapshot Type
 			RTBNone = New RibbonToggleButton
-			RTBNone.Text = GetNoneText()
+			RTBNone.Text = My.Resources.SnapshotNone
 			RTBSimple = New RibbonToggleButton
-			RTBSimple.Text = GetSimpleText()
+			RTBSimple.Text = My.Resources.SnapshotSimple
 			RTBIcons = New RibbonToggleButton
 			RTBIcons.Text = "Icons"
 			RTBMenus.Items.Add(lvarCalculationLabel)
@@ -105,8 +105,8 @@ Partial Public Class PowerPanels
 			RTBMenus.Items.Add(RTBSimple)
 			RTBMenus.Items.Add(New RibbonSeparator)
 			RTBMenus.Items.Add(RTBIcons)
-			RGSnapshotMenus.Items.Add(RCBSimpleCalculations)
-			RGSnapshotMenus.Items.Add(RTBMenus)
+			RGSnapshotCalculations.Items.Add(RCBSimpleCalculations)
+			RGSnapshotCalculations.Items.Add(RTBMenus)
 			' The three Show toggles share one click handler, so that handler must tell them
 			' apart by sender.
 			AddHandler RTBNone.Click, AddressOf OnRibbonItemClick
@@ -115,7 +115,7 @@ Partial Public Class PowerPanels
 		End If
 
 		' Icon Sets
-		If RGSnapshotIcons.Items.Count = 0 Then
+		If RGSnapshotIconSets.Items.Count = 0 Then
 			RCBSimpleIcons = New RibbonComboBox
 			RCBSimpleIcons.DropDownStyle = RibbonComboBoxStyle.DropDownList
 			RCBSimpleIcons.MaxDropDownItems = 15
@@ -182,11 +182,11 @@ Partial Public Class PowerPanels
 			RTBSimpleIcons.Items.Add(RTBIconFlat)
 			RTBSimpleIcons.Items.Add(New RibbonSeparator)
 			RTBSimpleIcons.Items.Add(RTBIconUp)
-			RGSnapshotIcons.Items.Add(RCBSimpleIcons)
-			RGSnapshotIcons.Items.Add(RTBSimpleIcons)
+			RGSnapshotIconSets.Items.Add(RCBSimpleIcons)
+			RGSnapshotIconSets.Items.Add(RTBSimpleIcons)
 			' The group stays hidden here. The setter-type check below decides whether it is
 			' shown.
-			RGSnapshotIcons.Visible = False
+			RGSnapshotIconSets.Visible = False
 		End If
 
 		' Simple Snapshot Colors Ribbon
@@ -208,7 +208,7 @@ Partial Public Class PowerPanels
 			RCBSimpleColors.Items.Add(lvarColorButton)
 			' No change
 			lvarColorButton = New RibbonButton("No change")
-			lvarColorButton.Tag = SnapshotSimpleColors.NoChange
+			lvarColorButton.Tag = SnapshotSimpleColors.None
 			RCBSimpleColors.Items.Add(lvarColorButton)
 			' Assign handler snapshot colors
 			For Each lvarColorItem In RCBSimpleColors.Items
@@ -227,12 +227,12 @@ Partial Public Class PowerPanels
 			RCBSimpleForeColor = New RibbonColorPicker
 			RCBSimpleForeColor.SmallImage = ImageList16.Images(31)
 			RCBSimpleForeColor.Name = "RCBSimpleForeColor"
-			RCBSimpleForeColor.ToolTip = GetForeColorToolTip()
+			RCBSimpleForeColor.ToolTip = My.Resources.SnapshotForeColor
 			' Outer background of simple snapshot pane
 			RCBSimpleBackColor = New RibbonColorPicker
 			RCBSimpleBackColor.SmallImage = ImageList16.Images(32)
 			RCBSimpleBackColor.Name = "RCBSimpleBackColor"
-			RCBSimpleBackColor.ToolTip = GetBackColorToolTip()
+			RCBSimpleBackColor.ToolTip = My.Resources.SnapshotBackColor
 			RTBSimpleColors = New RibbonToolBar
 			RTBSimpleColors.Items.Add(RCBSimpleForeColor)
 			RTBSimpleColors.Items.Add(New RibbonSeparator)
@@ -266,7 +266,7 @@ Partial Public Class PowerPanels
 			lvarViewButton.Tag = SnapshotSimpleColors.Negative
 			RCBSimpleView.Items.Add(lvarViewButton)
 			lvarViewButton = New RibbonButton("No change")
-			lvarViewButton.Tag = SnapshotSimpleColors.NoChange
+			lvarViewButton.Tag = SnapshotSimpleColors.None
 			RCBSimpleView.Items.Add(lvarViewButton)
 			' Assign handler snapshot view
 			For Each lvarViewItem In RCBSimpleView.Items
@@ -281,7 +281,7 @@ Partial Public Class PowerPanels
 			Next
 			' Simple Snapshot Display options
 			RBSimpleDisplay = New RibbonButton
-			RBSimpleDisplay.Text = GetSimpleDisplayText()
+			RBSimpleDisplay.Text = My.Resources.SnapshotSimpleDisplay
 			' View label
 			lvarViewLabel = New RibbonLabel("View")
 			RTBSimpleView.Items.Add(lvarViewLabel)
@@ -307,8 +307,8 @@ Partial Public Class PowerPanels
 			' no measures it stays empty and nothing is selected. Otherwise the first measure
 			' becomes the selection.
 			lvarButtonsFound = False
-			If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotTable IsNot Nothing Then
-				lvarPivotMeasures = CType(Me.PivotTable.PivotTable.PivotMeasures, PivotMeasures)
+			If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotData IsNot Nothing Then
+				lvarPivotMeasures = CType(Me.PivotTable.PivotData.PivotMeasures, PivotMeasures)
 				If lvarPivotMeasures IsNot Nothing AndAlso lvarPivotMeasures.Count > 0 Then
 					For Each lvarPivotMeasure In lvarPivotMeasures
 						' Selection Menu Option
@@ -332,7 +332,7 @@ Partial Public Class PowerPanels
 		' three cases therefore leaves all toggles unchecked and all three groups hidden.
 		RGSnapshotColors.Visible = False
 		RGSnapshotView.Visible = False
-		RGSnapshotIcons.Visible = False
+		RGSnapshotIconSets.Visible = False
 		RTBSimple.Checked = False
 		RTBNone.Checked = False
 		RTBIcons.Checked = False
@@ -344,7 +344,7 @@ Partial Public Class PowerPanels
 		End If
 
 		' Simple Snapshot Setter type
-		Select Case Me.PivotTable.Snapshot.SetterType
+		Select Case Me.PivotTable.SnapShotSetter.Type
 			Case SnapShotSetterType.None
 				RTBNone.Checked = True
 			Case SnapShotSetterType.Simple
@@ -355,7 +355,7 @@ Partial Public Class PowerPanels
 		' Colours apply only to Simple and icons only to Icons. The view and measure group
 		' serves both.
 		RGSnapshotColors.Visible = RTBSimple.Checked
-		RGSnapshotIcons.Visible = RTBIcons.Checked
+		RGSnapshotIconSets.Visible = RTBIcons.Checked
 		RGSnapshotView.Visible = RTBSimple.Checked OrElse RTBIcons.Checked
 
 		' Current colors
@@ -380,24 +380,24 @@ Partial Public Class PowerPanels
 			lvarColorState = CType(lvarSelectedColor.Tag, SnapshotSimpleColors)
 			Select Case lvarColorState
 				Case SnapshotSimpleColors.Positive
-					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.PositiveForeColor
-					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.PositiveBackColor
+					RCBSimpleForeColor.Color = Me.PivotTable.SnapShotSetter.PositiveFore
+					RCBSimpleBackColor.Color = Me.PivotTable.SnapShotSetter.PositiveBack
 				Case SnapshotSimpleColors.Negative
-					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.NegativeForeColor
-					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.NegativeBackColor
-				Case SnapshotSimpleColors.NoChange
-					RCBSimpleForeColor.Color = Me.PivotTable.Snapshot.NoChangeForeColor
-					RCBSimpleBackColor.Color = Me.PivotTable.Snapshot.NoChangeBackColor
+					RCBSimpleForeColor.Color = Me.PivotTable.SnapShotSetter.NegativeFore
+					RCBSimpleBackColor.Color = Me.PivotTable.SnapShotSetter.NegativeBack
+				Case SnapshotSimpleColors.None
+					RCBSimpleForeColor.Color = Me.PivotTable.SnapShotSetter.NoneFore
+					RCBSimpleBackColor.Color = Me.PivotTable.SnapShotSetter.NoneBack
 			End Select
 			If Me.PivotTable IsNot Nothing Then
 				' The snapshot is refreshed before the table is redrawn.
-				Me.PivotTable.RefreshSnapshot()
+				Me.PivotTable.DisplaySnapshotImage()
 				Me.PivotTable.Refresh()
 			End If
 		End If
 
 		' Current icons
-		If RGSnapshotIcons.Visible Then
+		If RGSnapshotIconSets.Visible Then
 			' This selects the icon-set entry whose tag equals the pivot table's SimpleIcons.
 			' If no entry matches, the earlier selection stays, which is Cylinder after the
 			' first build.
@@ -406,7 +406,7 @@ Partial Public Class PowerPanels
 					If lvarSelectedIconItem.Tag.GetType Is GetType(SnapshotSimpleIcons) Then
 						lvarSelectedIcon = TryCast(lvarSelectedIconItem, RibbonButton)
 						If lvarSelectedIcon IsNot Nothing Then
-							If CType(lvarSelectedIcon.Tag, SnapshotSimpleIcons) = Me.PivotTable.Snapshot.SimpleIcons Then
+							If CType(lvarSelectedIcon.Tag, SnapshotSimpleIcons) = Me.PivotTable.SnapShotSetter.Icons Then
 								RCBSimpleIcons.SelectedItem = lvarSelectedIcon
 								Exit For
 							End If
@@ -471,7 +471,7 @@ Partial Public Class PowerPanels
 					RTBIconUp.SmallImage = ImageList16.Images(146)
 			End Select
 			If Me.PivotTable IsNot Nothing Then
-				Me.PivotTable.RefreshSnapshot()
+				Me.PivotTable.DisplaySnapshotImage()
 				Me.PivotTable.Refresh()
 			End If
 		End If

@@ -565,6 +565,8 @@ Namespace C1.Win.C1Ribbon
                                                        RaiseEvent ComboItemChanged(Me, e)
                                                    End Sub
             AddHandler Combo.TextChanged, Sub(s, e) RaiseEvent TextChanged(Me, e)
+            ' An item the user picks from the list is clicked, as a menu item is.
+            AddHandler Combo.ComboBox.SelectionChangeCommitted, Sub(s, e) SelectedItem?.PerformClick()
         End Sub
         Friend ReadOnly Property Combo As ToolStripComboBox
             Get

@@ -26,8 +26,8 @@ Partial Public Class StaticCell
         If (CV IsNot Nothing) Then
             P = CV
         End If
-        If (DirectCast(Me.MemberwiseClone(), StaticCell).CV IsNot Nothing) Then
-            C = DirectCast(Me.MemberwiseClone(), StaticCell).CV
+        If (Me.StaticCell2.CV IsNot Nothing) Then
+            C = Me.StaticCell2.CV
         End If
 
         ' Only the first matching case runs. Any DbType not listed here leaves result as Nothing.

@@ -15,7 +15,7 @@ Partial Public Class StaticCell
         Dim V As Object = Nothing
 
         If Not CV Is Nothing Then V2 = CV
-        If Not Me.CV Is Nothing Then V1 = Me.CV
+        If Not Me.StaticCell2.CV Is Nothing Then V1 = Me.StaticCell2.CV
 
         Select Case True
             Case DT = System.Data.DbType.Double

@@ -8,8 +8,8 @@ Partial Public Class StaticCell
         Dim Result As Object = Nothing
         If Not Me.CV Is Nothing Then Denominator = Me.CV
 
-        'Create an intermediate cell of the current cell, select the ratio value.
-        If Not CType(Me.MemberwiseClone(), StaticCell).CV Is Nothing Then Numerator = CType(Me.MemberwiseClone(), StaticCell).CV
+        'The numerator is the value of the cell compared with this one.
+        If Not Me.StaticCell2.CV Is Nothing Then Numerator = Me.StaticCell2.CV
 
         Select Case True
             Case Me.DT = DbType.Double
