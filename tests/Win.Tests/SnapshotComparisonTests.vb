@@ -16,4 +16,13 @@ Public Class SnapshotComparisonTests
         Assert.Equal(20.5, CDbl(Updated.Difference()))
     End Sub
 
+    <Fact>
+    Public Sub TheRatiosCompareTheCurrentValueWithTheUpdatedOne()
+        Dim Updated As New StaticCell() With {.DT = Data.DbType.Double, .CV = 15.0, .StaticCell2 = New StaticCell() With {.DT = Data.DbType.Double, .CV = 20.0}}
+
+        Assert.Equal(133.333, CDbl(Updated.Ratio()), 3)
+        Assert.Equal(25.0, CDbl(Updated.DifferencePercent()), 3)
+        Assert.Equal(33.333, CDbl(Updated.Markup()), 3)
+    End Sub
+
 End Class
