@@ -201,6 +201,7 @@ Partial Public Class PowerPanels
         Me.InitialiseSnapshotMenus()
         Me.RCTSparkline.Visible = MyHasTable
         Me.RCTChart.Visible = Me.PivotGraph IsNot Nothing OrElse Me.PivotGraph3D IsNot Nothing
+        If Me.PivotGraph IsNot Nothing Then Me.InitialiseHeaderFooterMenus()
         Me.RCTAnalysis.Visible = MyHasTable OrElse Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
         Me.RTRankTrend.Visible = Me.RankTrendTable IsNot Nothing
         If Me.RankTrendTable IsNot Nothing Then Me.InitialiseRankTrendMenus(Me.RankTrendTable)

@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from PowerPanels.39.vb.
+' Left out (README): the header and footer menu builders; InitializeComponent builds the same menus from the same fields (RMGraphHeader/RMGraphFooter and their buttons, here under the names RMHeader, MenuHeader*, LabelHeader*, RMFooter, MenuFooter*, LabelFooter* of another design), so they stand twice; moved line for line from PowerPanels.39.vb.
 
 Imports C1.Win
 Imports C1.C1Excel
@@ -101,82 +101,6 @@ Partial Public Class PowerPanels
         AddHandler MenuFooterEast.Click, AddressOf OnPivotGraph2DHeaderFooter
         AddHandler MenuFooterWest.Click, AddressOf OnPivotGraph2DHeaderFooter
         AddHandler RBFooterStyle.Click, AddressOf OnPivotGraph2DHeaderFooter
-
-    End Sub
-
-    ''' <summary>
-    ''' Makes the header and footer menus match the current chart. Both menus must already be
-    ''' built, or the item fields are Nothing.
-    ''' </summary>
-    Private Sub InitialiseHeaderFooterMenus()
-        ' Stays True while the menus are being synced to the chart, so checks set here can be
-        ' told apart from user clicks. The early exit below returns with it still True.
-        mvarFiregraph = True
-
-        ' Everything is cleared first, so a hidden title, or a compass value other than the
-        ' four below, leaves no item checked.
-        MenuHeaderShowHide.Checked = False
-        MenuHeaderNorth.Checked = False
-        MenuHeaderSouth.Checked = False
-        MenuHeaderEast.Checked = False
-        MenuHeaderWest.Checked = False
-
-        MenuFooterShowHide.Checked = False
-        MenuFooterNorth.Checked = False
-        MenuFooterSouth.Checked = False
-        MenuFooterEast.Checked = False
-        MenuFooterWest.Checked = False
-
-        RTBHeaderText.Enabled = False
-        RTBFooterText.Enabled = False
-
-        ' When PivotTrend is Nothing, pgck is Nothing. A non-null object of another type makes
-        ' CType throw.
-        Dim pgck As Cydalio.Win.OLAP.PivotGraph = CType(PivotTrend, Cydalio.Win.OLAP.PivotGraph)
-
-        ' Without a chart, every item stays unchecked and both text boxes stay disabled.
-        If pgck Is Nothing Then
-            Exit Sub
-        End If
-
-        MenuHeaderShowHide.Checked = pgck.Header.Visible
-        ' The text and compass are read only for a visible header. A hidden one keeps its
-        ' disabled box showing the old text.
-        If MenuHeaderShowHide.Checked Then
-            RTBHeaderText.Enabled = True
-            RTBHeaderText.Text = pgck.Header.Text
-            ' At most one compass item ends up checked, so the four act as a single choice.
-            Select Case pgck.Header.Compass
-                Case C1.Win.C1Chart.CompassEnum.North
-                    MenuHeaderNorth.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.South
-                    MenuHeaderSouth.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.East
-                    MenuHeaderEast.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.West
-                    MenuHeaderWest.Checked = True
-            End Select
-        End If
-
-        MenuFooterShowHide.Checked = pgck.Footer.Visible
-        ' Same rule as the header: the text and compass are read only when the footer is
-        ' visible.
-        If MenuFooterShowHide.Checked Then
-            RTBFooterText.Enabled = True
-            RTBFooterText.Text = pgck.Footer.Text
-            Select Case pgck.Footer.Compass
-                Case C1.Win.C1Chart.CompassEnum.North
-                    MenuFooterNorth.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.South
-                    MenuFooterSouth.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.East
-                    MenuFooterEast.Checked = True
-                Case C1.Win.C1Chart.CompassEnum.West
-                    MenuFooterWest.Checked = True
-            End Select
-        End If
-
-        mvarFiregraph = False
 
     End Sub
 

@@ -14,13 +14,13 @@ Partial Public Class PowerPanels
     ''' apart. The Visible buttons toggle the current state, and the compass buttons set one
     ''' fixed side.
     ''' </summary>
-    Private Sub OnPivotGraph2DHeaderFooter(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPivotGraph2DHeaderFooter(ByVal MySender As Object, ByVal e As System.EventArgs) Handles RTBHeaderVisible.Click, RTBHeaderCompassNorth.Click, RTBHeaderCompassSouth.Click, RTBHeaderCompassEast.Click, RTBHeaderCompassWest.Click, RTBFooterVisible.Click, RTBFooterCompassNorth.Click, RTBFooterCompassSouth.Click, RTBFooterCompassEast.Click, RTBFooterCompassWest.Click
 
         Dim graph As Cydalio.Win.OLAP.PivotGraph
 
         If MySender Is Nothing Then Exit Sub
 
-        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+        graph = Me.PivotGraph
 
         If graph Is Nothing Then Exit Sub
 
@@ -82,7 +82,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+        graph = Me.PivotGraph
 
         If graph Is Nothing Then Exit Sub
 
@@ -103,14 +103,14 @@ Partial Public Class PowerPanels
     End Sub
 
     ''' <summary>
-    ''' Opens the styles explorer on the header of the active graph. Does nothing when no
-    ''' control is active, because CType of Nothing gives Nothing.
+    ''' Opens the styles explorer on the header of the current sheet's graph. Does nothing when
+    ''' the sheet holds no graph.
     ''' </summary>
-    Private Sub OnRBHeaderStyle(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRBHeaderStyle(ByVal sender As Object, ByVal e As System.EventArgs) Handles RBHeaderStyle.Click
 
         Dim graph As Cydalio.Win.OLAP.PivotGraph
 
-        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+        graph = Me.PivotGraph
 
         If graph Is Nothing Then Exit Sub
 
@@ -133,11 +133,11 @@ Partial Public Class PowerPanels
 
     End Sub
 
-    Private Sub OnRBFooterStyle(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRBFooterStyle(ByVal sender As Object, ByVal e As System.EventArgs) Handles RBFooterStyle.Click
 
         Dim graph As Cydalio.Win.OLAP.PivotGraph
 
-        graph = CType(ActiveControl, Cydalio.Win.OLAP.PivotGraph)
+        graph = Me.PivotGraph
 
         If graph Is Nothing Then Exit Sub
 

@@ -368,6 +368,8 @@ Partial Class PowerPanels
         Me.RLHeaderMore = New C1.Win.C1Ribbon.RibbonLabel()
         Me.RLFooterCompass = New C1.Win.C1Ribbon.RibbonLabel()
         Me.RLFooterMore = New C1.Win.C1Ribbon.RibbonLabel()
+        Me.RBHeaderStyle = New C1.Win.C1Ribbon.RibbonButton()
+        Me.RBFooterStyle = New C1.Win.C1Ribbon.RibbonButton()
         Me.RTBHeaderVisible = New C1.Win.C1Ribbon.RibbonToggleButton()
         Me.RTBHeaderCompassNorth = New C1.Win.C1Ribbon.RibbonToggleButton()
         Me.RTBHeaderCompassSouth = New C1.Win.C1Ribbon.RibbonToggleButton()
@@ -821,6 +823,7 @@ Partial Class PowerPanels
         Me.RMGraphHeader.Items.Add(Me.RTBHeaderCompassSouth)
         Me.RMGraphHeader.Items.Add(Me.RTBHeaderCompassEast)
         Me.RMGraphHeader.Items.Add(Me.RTBHeaderCompassWest)
+        Me.RMGraphHeader.Items.Add(Me.RBHeaderStyle)
         Me.RMGraphHeader.Name = "RMGraphHeader"
         Me.RMGraphHeader.Text = "Graph Header"
         '
@@ -833,6 +836,7 @@ Partial Class PowerPanels
         Me.RMGraphFooter.Items.Add(Me.RTBFooterCompassSouth)
         Me.RMGraphFooter.Items.Add(Me.RTBFooterCompassEast)
         Me.RMGraphFooter.Items.Add(Me.RTBFooterCompassWest)
+        Me.RMGraphFooter.Items.Add(Me.RBFooterStyle)
         Me.RMGraphFooter.Name = "RMGraphFooter"
         Me.RMGraphFooter.Text = "Graph Footer"
         '
@@ -2626,6 +2630,16 @@ Partial Class PowerPanels
         '
         Me.RLFooterMore.Name = "RLFooterMore"
         Me.RLFooterMore.Text = "Footer More"
+        '
+        'RBHeaderStyle
+        '
+        Me.RBHeaderStyle.Name = "RBHeaderStyle"
+        Me.RBHeaderStyle.Text = "Style..."
+        '
+        'RBFooterStyle
+        '
+        Me.RBFooterStyle.Name = "RBFooterStyle"
+        Me.RBFooterStyle.Text = "Style..."
         '
         'RTBHeaderVisible
         '

@@ -92,12 +92,13 @@ Public Class GraphRibbonTests
     End Sub
 
     <Fact>
-    Public Sub TheLegendGridlineAndDataLabelMenusShowTheGraphsLegendGridlinesAndLabels()
+    Public Sub TheChartAreaMenusShowAndHideTheGraphsLegendGridlinesLabelsAndHeader()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Application.DoEvents()
         Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
         Dim MyLegendShown As Boolean = MyGraph.Legend.Visible
+        Dim MyHeaderShown As Boolean = MyGraph.Header.Visible
         Dim MyLegends As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphLegends")
         Dim MyGridLinesY As RibbonMenu = RibbonItem(Of RibbonMenu)(RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphGridLines").Items.Cast(Of RibbonItem)(), "RMGrildLinesY")
         Dim MyYToggles As RibbonToggleGroup = MyGridLinesY.Items.OfType(Of RibbonToggleGroup)().Single()
@@ -107,8 +108,10 @@ Public Class GraphRibbonTests
         RibbonItem(Of RibbonToggleButton)(MyLegends.Items.Cast(Of RibbonItem)(), "RTBLegendVisible").PerformClick()
         RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYMajor").PerformClick()
         MyNorth.PerformClick()
+        RibbonItem(Of RibbonToggleButton)(RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphHeader").Items.Cast(Of RibbonItem)(), "RTBHeaderVisible").PerformClick()
 
         Assert.Equal(Not MyLegendShown, MyGraph.Legend.Visible)
+        Assert.Equal(Not MyHeaderShown, MyGraph.Header.Visible)
         Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
         Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
         Assert.False(RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYNone").Pressed)
