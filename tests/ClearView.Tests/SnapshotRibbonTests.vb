@@ -8,12 +8,17 @@ Imports Xunit
 ''' <summary>
 ''' The main window's Snap Shot button keeps the values of the report's pivot table as its snapshot; once the table
 ''' shows other values, the snapshot tab's calculations (InitialiseSnapshotMenus, from InitialiseRibbon) show the
-''' comparison in its cells, highlighted by the rise or fall.
+''' comparison in its cells, highlighted by the rise or fall, and its Display button lists the cells that fell or rose.
 ''' </summary>
 Public Class SnapshotRibbonTests
     Inherits SampleWindowTests
 
     Private Const Query As String = "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales] WHERE ([Date].[Calendar].[YEAR])"
+    Private mvarTable As Cydalio.Win.OLAP.PivotTable
+    Private mvarRows As Integer()
+    Private mvarColumn As Integer
+    Private mvarCurrent As Double()
+    Private mvarGroups As List(Of C1.Win.C1Ribbon.RibbonGroup)
 
     Private Shared Sub Wait(ByVal MyDone As Func(Of Boolean))
         For i As Integer = 1 To 1000
@@ -23,8 +28,8 @@ Public Class SnapshotRibbonTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub TheDifferenceShowsTheUpdatedValuesLessTheSnapshotsInTheirColours()
+    ''' <summary>A report of 2023's quantities by product, its snapshot taken, then showing 2024's.</summary>
+    Private Sub CompareTwoYears()
         Dim MySource As DataSource = SampleSource()
         Dim MySheets As New ReportSheetTypes
         Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
@@ -37,25 +42,51 @@ Public Class SnapshotRibbonTests
         mvarWindow.Show()
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
         Wait(Function() mvarWindow.PivotTable IsNot Nothing AndAlso mvarWindow.PivotTable.Rows.Count > 2)
-        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
-        Dim MyColumn As Integer = MyTable.Cols.Fixed
-        Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
-        Dim MyCurrent As Double() = MyRows.Select(Function(r) CDbl(MyTable.GetCellValue(r, MyColumn))).ToArray()
+        mvarTable = mvarWindow.PivotTable
+        mvarColumn = mvarTable.Cols.Fixed
+        mvarRows = Enumerable.Range(mvarTable.Rows.Fixed, mvarTable.Rows.Count - mvarTable.Rows.Fixed).ToArray()
+        mvarCurrent = mvarRows.Select(Function(r) CDbl(mvarTable.GetCellValue(r, mvarColumn))).ToArray()
         Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
-        Dim MyGroups = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)()).ToList()
+        mvarGroups = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)()).ToList()
 
-        MyGroups.Single(Function(g) g.Name = "RGSnapShot").Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = "RBSnapShot").PerformClick()
-        MyTable.ExecuteQuery(Query.Replace("YEAR", "2024"))
-        Wait(Function() MyRows.Select(Function(r) CDbl(MyTable.GetCellValue(r, MyColumn))).SequenceEqual(MyCurrent) = False)
-        Dim MyCalculations As C1.Win.C1Ribbon.RibbonComboBox = MyGroups.Single(Function(g) g.Name = "RGSnapshotCalculations").Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single()
-        MyCalculations.SelectedItem = MyCalculations.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "Difference (Current - Updated)")
-        MyCalculations.SelectedItem.PerformClick()
+        mvarGroups.Single(Function(g) g.Name = "RGSnapShot").Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = "RBSnapShot").PerformClick()
+        mvarTable.ExecuteQuery(Query.Replace("YEAR", "2024"))
+        Wait(Function() mvarRows.Select(Function(r) CDbl(mvarTable.GetCellValue(r, mvarColumn))).SequenceEqual(mvarCurrent) = False)
+    End Sub
 
-        Dim MyDifferences As Double() = MyRows.Select(Function(r, i) CDbl(MyTable.GetCellValue(r, MyColumn)) - MyCurrent(i)).ToArray()
+    ''' <summary>Picks an item from a ribbon combo's list, as the user does.</summary>
+    Private Shared Sub Pick(ByVal MyCombo As C1.Win.C1Ribbon.RibbonComboBox, ByVal MyText As String)
+        MyCombo.SelectedItem = MyCombo.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = MyText)
+        MyCombo.SelectedItem.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TheDifferenceShowsTheUpdatedValuesLessTheSnapshotsInTheirColours()
+        CompareTwoYears()
+
+        Pick(mvarGroups.Single(Function(g) g.Name = "RGSnapshotCalculations").Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(), "Difference (Current - Updated)")
+
+        Dim MyDifferences As Double() = mvarRows.Select(Function(r, i) CDbl(mvarTable.GetCellValue(r, mvarColumn)) - mvarCurrent(i)).ToArray()
         Assert.Contains(MyDifferences, Function(d) d <> 0)
-        Assert.Equal(MyDifferences.Select(Function(d) FormatNumber(d, 2)).ToArray(), MyRows.Select(Function(r) MyTable.GetDataDisplay(r, MyColumn)).ToArray())
-        Assert.Equal(MyDifferences.Select(Function(d) {"SnapshotNegative", "SnapshotNone", "SnapshotPositive"}(Math.Sign(d) + 1)).ToArray(), MyRows.Select(Function(r) MyTable.GetCellStyle(r, MyColumn).Name).ToArray())
-        Assert.True(MyGroups.Single(Function(g) g.Name = "RGSnapshotColors").Visible)
+        Assert.Equal(MyDifferences.Select(Function(d) FormatNumber(d, 2)).ToArray(), mvarRows.Select(Function(r) mvarTable.GetDataDisplay(r, mvarColumn)).ToArray())
+        Assert.Equal(MyDifferences.Select(Function(d) {"SnapshotNegative", "SnapshotNone", "SnapshotPositive"}(Math.Sign(d) + 1)).ToArray(), mvarRows.Select(Function(r) mvarTable.GetCellStyle(r, mvarColumn).Name).ToArray())
+        Assert.True(mvarGroups.Single(Function(g) g.Name = "RGSnapshotColors").Visible)
+    End Sub
+
+    <Fact>
+    Public Sub TheDisplayButtonListsTheCellsThatFellInTheSnapshotExplorer()
+        CompareTwoYears()
+        Dim MyBars As List(Of C1.Win.C1Ribbon.RibbonToolBar) = mvarGroups.Single(Function(g) g.Name = "RGSnapshotView").Items.OfType(Of C1.Win.C1Ribbon.RibbonToolBar)().ToList()
+        Dim MyView As C1.Win.C1Ribbon.RibbonToolBar = MyBars.Single(Function(b) b.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Any())
+        MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single().SelectedItem = MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single().Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "Negative values")
+
+        MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Single().PerformClick()
+
+        Dim MyFell As Integer() = Enumerable.Range(0, mvarRows.Length).Where(Function(i) CDbl(mvarTable.GetCellValue(mvarRows(i), mvarColumn)) < mvarCurrent(i)).ToArray()
+        Dim MyGrid As Cydalio.Win.OLAP.PowerPanelsGrid = mvarWindow.SnapshotExplorer.SimpleGrid
+        Assert.NotEmpty(MyFell)
+        Assert.Equal(MyFell.Length + 1, MyGrid.Rows.Count)
+        Assert.Equal(MyFell.Select(Function(i) mvarCurrent(i)).ToArray(), Enumerable.Range(1, MyFell.Length).Select(Function(r) CDbl(MyGrid.GetDataDisplay(r, 2))).ToArray())
     End Sub
 
 End Class
