@@ -184,9 +184,11 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' Fills the panel menu's links with the panels that follow the current panel in its sheet's
-    ''' cascade (a click selects that panel) and enables the menu when there is one.
+    ''' cascade (a click selects that panel) and enables the menu when there is one; the paste
+    ''' menus first offer the graphs of the copied panel.
     ''' </summary>
     Private Sub PreparePanelLinkMenus()
+        Me.PreparePastePanelMenus()
         Dim MySheet As CVReportSheet = CType(Me.CurrentSheet, CVReportSheet)
         Dim MyPanel As SmartPanel = CType(Me.CurrentPanel, SmartPanel)
         If MySheet Is Nothing OrElse MyPanel Is Nothing Then Return

@@ -1,3 +1,4 @@
+' Left out (README): the paste menus of another design (a PanelClipboard, RankTrendTable.RSData.Items, CurrentMemberGraphType.ActualRankGraph..., SegmentationControl.SegmentationResult and the MenuAddGraph/MenuAddGraph3D menus, which nothing holds); PowerPanels.Quadrant.Gaps.vb offers the rank quadrant graph of the copied panel.
 Imports System.Drawing.Printing
 Imports C1.C1Excel
 Imports C1.C1Report

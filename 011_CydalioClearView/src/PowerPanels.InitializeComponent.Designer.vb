@@ -3055,6 +3055,10 @@ Partial Class PowerPanels
         Me.mnuSaveAsExcel.Text = "Save as Excel without asking"
         Me.RBSaveAs.Items.Add(Me.mnuSaveAsExcel)
         '
+        'ContextMenuStrip (CreatePanelHeaderMenus appends the panel header's menu items to it)
+        '
+        Me.ContextMenuStrip = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        '
         'MenuCopyPanel
         '
         Me.MenuCopyPanel = New System.Windows.Forms.ToolStripMenuItem()

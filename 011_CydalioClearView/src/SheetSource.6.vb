@@ -77,7 +77,7 @@ Partial Public Class SheetSource
                 Exit Sub
         End Select
 
-        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByPanelID(MyPivotGraphQuery.PanelID)
+        Dim mvarPanel As SmartPanel = mvarOwnerDocument.GetPanelByID(MyPivotGraphQuery.PanelID)
 
         Select Case True
             Case mvarPanel Is Nothing

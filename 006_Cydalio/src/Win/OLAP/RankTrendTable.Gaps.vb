@@ -28,12 +28,13 @@ Namespace Win.OLAP
 
 
         ''' <summary>
-        ''' A new rank quadrant graph on this table, kept with its other graphs; Nothing when it
-        ''' cannot be built.
+        ''' A new rank quadrant graph on this table, kept with its other graphs and plotting the
+        ''' table's ranked members; Nothing when it cannot be built.
         ''' </summary>
         Public Function GetRankQuadrantGraph() As Cydalio.BIAnalysis.RankStability.RankQuadrantGraph
             Try
                 Dim MyRankQuadrantGraph As New Cydalio.BIAnalysis.RankStability.RankQuadrantGraph(Me)
+                If Me.RSData IsNot Nothing Then MyRankQuadrantGraph.PrepareQuadrantGraph(Me.RSData.RSMembers)
                 Me.RankQuadrantGraphs.Add(MyRankQuadrantGraph)
                 Return MyRankQuadrantGraph
             Catch ex As Exception
