@@ -1,4 +1,3 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them), resting on names of another design.
 Imports Cydalio.Connectors.Olap
 Imports Cydalio.Win.OLAP
 
@@ -41,11 +40,11 @@ Partial Public Class DialogDesignRankAnalysis
         Dim MyCalculatedSet As CalculatedSet
 
         ' Every area refuses drops until this pass decides otherwise.
-        RowsArea.AllowDrop = False
-        StartArea.AllowDrop = False
-        EndArea.AllowDrop = False
-        MeasuresArea.AllowDrop = False
-        FilterArea.AllowDrop = False
+        RowData.AllowDrop = False
+        StartMemberData.AllowDrop = False
+        EndMemberData.AllowDrop = False
+        MeasureData.AllowDrop = False
+        FilterData.AllowDrop = False
 
         ' The resets below run after this call, so all five area items start disabled,
         ' untagged and with empty submenus, whatever state it left them in.
@@ -98,11 +97,11 @@ Partial Public Class DialogDesignRankAnalysis
                     ' A time member can fill the start slot only while it is empty. When the
                     ' slot is taken, the member may still go to the filter if it is not of the
                     ' same family as the start item.
-                    If StartArea.Items.Count > 0 Then
-                        StartArea.AllowDrop = False
+                    If StartMemberData.Items.Count > 0 Then
+                        StartMemberData.AllowDrop = False
                         MySender.MenuAddToStartArea.Enabled = False
                         MySender.MenuAddToStartArea.Tag = Nothing
-                        If Not StartArea.IsSameFamily(CType(MyData, Member)) Then
+                        If Not StartMemberData.IsSameFamily(CType(MyData, Member)) Then
                             FilterAllowed = True
                         End If
                     Else
@@ -110,14 +109,14 @@ Partial Public Class DialogDesignRankAnalysis
                         ' is not already the end member and is of the same family as it. With
                         ' the end slot empty, any time member is accepted.
                         ExcludedByEnd = False
-                        If EndArea.Items.Count > 0 Then
-                            ExcludedByEnd = EndArea.Contains(CType(MyData, Member).UniqueName)
+                        If EndMemberData.Items.Count > 0 Then
+                            ExcludedByEnd = EndMemberData.Contains(CType(MyData, Member).UniqueName)
                             If Not ExcludedByEnd Then
-                                ExcludedByEnd = Not EndArea.IsSameFamily(CType(MyData, Member))
+                                ExcludedByEnd = Not EndMemberData.IsSameFamily(CType(MyData, Member))
                             End If
                         End If
                         If Not ExcludedByEnd Then
-                            StartArea.AllowDrop = True
+                            StartMemberData.AllowDrop = True
                             MySender.MenuAddToStartArea.Enabled = True
                             MySender.MenuAddToStartArea.Tag = MyData
                             FilterAllowed = True
@@ -126,23 +125,23 @@ Partial Public Class DialogDesignRankAnalysis
 
                     ' This mirrors the start-slot logic with the roles of start and end
                     ' swapped.
-                    If EndArea.Items.Count > 0 Then
-                        EndArea.AllowDrop = False
+                    If EndMemberData.Items.Count > 0 Then
+                        EndMemberData.AllowDrop = False
                         MySender.MenuAddToEndArea.Enabled = False
                         MySender.MenuAddToEndArea.Tag = Nothing
-                        If Not EndArea.IsSameFamily(CType(MyData, Member)) Then
+                        If Not EndMemberData.IsSameFamily(CType(MyData, Member)) Then
                             FilterAllowed = True
                         End If
                     Else
                         ExcludedByStart = False
-                        If StartArea.Items.Count > 0 Then
-                            ExcludedByStart = StartArea.Contains(CType(MyData, Member).UniqueName)
+                        If StartMemberData.Items.Count > 0 Then
+                            ExcludedByStart = StartMemberData.Contains(CType(MyData, Member).UniqueName)
                             If Not ExcludedByStart Then
-                                ExcludedByStart = Not StartArea.IsSameFamily(CType(MyData, Member))
+                                ExcludedByStart = Not StartMemberData.IsSameFamily(CType(MyData, Member))
                             End If
                         End If
                         If Not ExcludedByStart Then
-                            EndArea.AllowDrop = True
+                            EndMemberData.AllowDrop = True
                             MySender.MenuAddToEndArea.Enabled = True
                             MySender.MenuAddToEndArea.Tag = MyData
                             FilterAllowed = True
@@ -154,16 +153,16 @@ Partial Public Class DialogDesignRankAnalysis
                     ' contents.
                     If FilterAllowed Then
                         InFilter = False
-                        InFilter = FilterArea.Contains(CType(MyData, Member).UniqueName)
+                        InFilter = FilterData.Contains(CType(MyData, Member).UniqueName)
                         If InFilter Then
                             FilterAllowed = False
                         Else
-                            FilterAllowed = Not FilterArea.IsSameFamily(CType(MyData, Member))
+                            FilterAllowed = Not FilterData.IsSameFamily(CType(MyData, Member))
                         End If
                     End If
 
                     If FilterAllowed Then
-                        FilterArea.AllowDrop = True
+                        FilterData.AllowDrop = True
                         MySender.MenuAddToFilter.Enabled = True
                         MySender.MenuAddToFilter.Tag = MyData
                         mnu = New ToolStripMenuItem(CType(MyData, Member).Caption, Nothing, AddressOf OnMenuAddToFilter)
@@ -202,13 +201,13 @@ Partial Public Class DialogDesignRankAnalysis
                     End If
 
                     Contained = False
-                    Contained = FilterArea.Contains(CType(MyData, Member).UniqueName)
+                    Contained = FilterData.Contains(CType(MyData, Member).UniqueName)
                     If Contained Then
                         Return
                     End If
 
                     Contained = False
-                    Contained = RowsArea.Contains(CType(MyData, Member).UniqueName)
+                    Contained = RowData.Contains(CType(MyData, Member).UniqueName)
                     If Contained Then
                         Return
                     End If
@@ -217,8 +216,8 @@ Partial Public Class DialogDesignRankAnalysis
                     RowHierarchies = Nothing
                     FilterDimensions = Nothing
                     FilterHierarchies = Nothing
-                    RowsArea.GetDimensions(RowDimensions, RowHierarchies)
-                    FilterArea.GetDimensions(FilterDimensions, FilterHierarchies)
+                    RowData.GetDimensions(RowDimensions, RowHierarchies)
+                    FilterData.GetDimensions(FilterDimensions, FilterHierarchies)
 
                     ExtendRows = False
                     FilterMember = False
@@ -230,7 +229,7 @@ Partial Public Class DialogDesignRankAnalysis
                     If NoRowDimensions AndAlso NoFilterDimensions Then
                         ' Expanding into rows is offered only for a member with children, and
                         ' only while the rows area is empty.
-                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowsArea.Items.Count <= 0
+                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowData.Items.Count <= 0
                         FilterMember = True
 
                         If ExtendRows Then
@@ -238,7 +237,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                         If FilterMember Then
-                            FilterArea.AllowDrop = True
+                            FilterData.AllowDrop = True
                             MySender.MenuAddToFilter.Enabled = True
                             MySender.MenuAddToFilter.Tag = MyData
                             mnu = New ToolStripMenuItem(CType(MyData, Member).Caption, Nothing, AddressOf OnMenuAddToFilter)
@@ -247,7 +246,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                     ElseIf NoRowDimensions AndAlso Not NoFilterDimensions Then
-                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowsArea.Items.Count <= 0
+                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowData.Items.Count <= 0
                         FilterMember = True
 
                         If FilterDimensions IsNot Nothing AndAlso FilterDimensions.Length > 0 Then
@@ -275,7 +274,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                         If FilterMember Then
-                            FilterArea.AllowDrop = True
+                            FilterData.AllowDrop = True
                             MySender.MenuAddToFilter.Enabled = True
                             MySender.MenuAddToFilter.Tag = MyData
                             mnu = New ToolStripMenuItem(CType(MyData, Member).Caption, Nothing, AddressOf OnMenuAddToFilter)
@@ -284,7 +283,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                     ElseIf Not NoRowDimensions AndAlso NoFilterDimensions Then
-                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowsArea.Items.Count <= 0
+                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowData.Items.Count <= 0
                         FilterMember = True
 
                         If RowDimensions IsNot Nothing AndAlso RowDimensions.Length > 0 Then
@@ -304,7 +303,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                         If FilterMember Then
-                            FilterArea.AllowDrop = True
+                            FilterData.AllowDrop = True
                             MySender.MenuAddToFilter.Enabled = True
                             MySender.MenuAddToFilter.Tag = MyData
                             mnu = New ToolStripMenuItem(CType(MyData, Member).Caption, Nothing, AddressOf OnMenuAddToFilter)
@@ -313,7 +312,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                     ElseIf Not NoRowDimensions AndAlso Not NoFilterDimensions Then
-                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowsArea.Items.Count <= 0
+                        ExtendRows = CType(MyData, Member).ChildCount > 0 AndAlso RowData.Items.Count <= 0
                         FilterMember = True
 
                         ' The rows scan runs first. The filter scan after it can only clear
@@ -350,7 +349,7 @@ Partial Public Class DialogDesignRankAnalysis
                         End If
 
                         If FilterMember Then
-                            FilterArea.AllowDrop = True
+                            FilterData.AllowDrop = True
                             MySender.MenuAddToFilter.Enabled = True
                             MySender.MenuAddToFilter.Tag = MyData
                             mnu = New ToolStripMenuItem(CType(MyData, Member).Caption, Nothing, AddressOf OnMenuAddToFilter)
@@ -366,7 +365,7 @@ Partial Public Class DialogDesignRankAnalysis
                 ' rows only while the rows area is empty, the level has members and it is not
                 ' already in rows.
                 If Not CType(MyData, Level).Dimension.IsTimeDimension Then
-                    If RowsArea.Items.Count > 0 Then
+                    If RowData.Items.Count > 0 Then
                         Exit Select
                     End If
 
@@ -374,7 +373,7 @@ Partial Public Class DialogDesignRankAnalysis
                         Exit Select
                     End If
 
-                    LevelInRows = RowsArea.Contains(CType(MyData, Level).UniqueName)
+                    LevelInRows = RowData.Contains(CType(MyData, Level).UniqueName)
                     If LevelInRows Then
                         Exit Select
                     End If
@@ -382,7 +381,7 @@ Partial Public Class DialogDesignRankAnalysis
                     ExtendLevel = True
                     ' With a non-empty filter, the level is blocked if the filter holds the
                     ' Measures dimension or the same hierarchy as the level.
-                    If FilterArea.Items.Count > 0 Then
+                    If FilterData.Items.Count > 0 Then
                         LevelDimension = ""
                         LevelHierarchy = ""
                         LevelDimension = CType(MyData, Level).Dimension.UniqueName
@@ -397,7 +396,7 @@ Partial Public Class DialogDesignRankAnalysis
 
                         FilterDimensionNames = Nothing
                         FilterHierarchyNames = Nothing
-                        FilterArea.GetDimensions(FilterDimensionNames, FilterHierarchyNames)
+                        FilterData.GetDimensions(FilterDimensionNames, FilterHierarchyNames)
 
                         If FilterDimensionNames IsNot Nothing AndAlso FilterDimensionNames.Length > 0 Then
                             For Index = FilterDimensionNames.GetLowerBound(0) To FilterDimensionNames.GetUpperBound(0)
@@ -421,7 +420,7 @@ Partial Public Class DialogDesignRankAnalysis
 
             Case MyData.GetType Is GetType(Measure)
                 ' Only one measure is offered, and only while the measure area is empty.
-                If MeasuresArea.Items.Count = 0 Then
+                If MeasureData.Items.Count = 0 Then
                     mnu = New ToolStripMenuItem(CType(MyData, Measure).Caption, Nothing, AddressOf OnMenuAddToMeasure)
                     mnu.Tag = MyData
                     MySender.MenuAddToMeasureArea.DropDownItems.Add(mnu)
@@ -430,7 +429,7 @@ Partial Public Class DialogDesignRankAnalysis
             Case MyData.GetType Is GetType(NamedSet)
                 ' Named and calculated sets go only to rows, and only while the rows area is
                 ' empty. The set object itself is the tag read by the handler.
-                If RowsArea.Items.Count > 0 Then
+                If RowData.Items.Count > 0 Then
                     Exit Select
                 End If
                 MyNamedSet = CType(MyData, NamedSet)
@@ -439,7 +438,7 @@ Partial Public Class DialogDesignRankAnalysis
                 MySender.MenuAddToRows.DropDownItems.Add(mnu)
 
             Case MyData.GetType Is GetType(CalculatedSet)
-                If RowsArea.Items.Count > 0 Then
+                If RowData.Items.Count > 0 Then
                     Exit Select
                 End If
                 MyCalculatedSet = CType(MyData, CalculatedSet)
@@ -461,11 +460,11 @@ Partial Public Class DialogDesignRankAnalysis
 
         ' Drop targets follow the menu, so dragging is accepted exactly where the context menu
         ' offers a choice.
-        RowsArea.AllowDrop = MySender.MenuAddToRows.Enabled
-        StartArea.AllowDrop = MySender.MenuAddToStartArea.Enabled
-        EndArea.AllowDrop = MySender.MenuAddToEndArea.Enabled
-        MeasuresArea.AllowDrop = MySender.MenuAddToMeasureArea.Enabled
-        FilterArea.AllowDrop = MySender.MenuAddToFilter.Enabled
+        RowData.AllowDrop = MySender.MenuAddToRows.Enabled
+        StartMemberData.AllowDrop = MySender.MenuAddToStartArea.Enabled
+        EndMemberData.AllowDrop = MySender.MenuAddToEndArea.Enabled
+        MeasureData.AllowDrop = MySender.MenuAddToMeasureArea.Enabled
+        FilterData.AllowDrop = MySender.MenuAddToFilter.Enabled
     End Sub
 
 #End Region

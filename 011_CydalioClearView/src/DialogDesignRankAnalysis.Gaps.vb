@@ -13,6 +13,10 @@ Partial Public Class DialogDesignRankAnalysis
         Me.PageDimensions.Controls.Add(Me.DimensionsSource)
         Me.PageMeasures.Controls.Add(Me.MeasureSource)
         Me.PageSets.Controls.Add(Me.NamedSetSource)
+        ' Their trees are built again on the dialog, whose licence they show the cube under.
+        For Each MySource As DimOlapReport In {Me.DimensionsSource, Me.MeasureSource, Me.NamedSetSource}
+            MySource.RefreshCube()
+        Next
         PlaceData(Me.SPRowData, Me.RowData, GetType(Cydalio.Connectors.Olap.Member))
         PlaceData(Me.SPStartMemberData, Me.StartMemberData, GetType(Cydalio.Connectors.Olap.Member))
         PlaceData(Me.SPEndMemberData, Me.EndMemberData, GetType(Cydalio.Connectors.Olap.Member))
@@ -76,5 +80,40 @@ Partial Public Class DialogDesignRankAnalysis
         Next
         Return MyObjects
     End Function
+
+    ''' <summary>
+    ''' A node picked in one of the cube browsers (the first commit's OnDimPropertyChanged, left out, waits for selectors of
+    ''' another design): the browser gets its rank analysis menus and OnDimensionItemSelected fills them with what the lists
+    ''' take of the node's object, and lets those lists take its drop.
+    ''' </summary>
+    Private Sub OnSourceAfterSelect(ByVal MySender As Object, ByVal e As TreeViewEventArgs) Handles mvarDimensionsSource.AfterSelect, mvarMeasureSource.AfterSelect, mvarNamedSetSource.AfterSelect
+        Dim MySource As DimOlapReport = CType(MySender, DimOlapReport)
+        MySource.PrepareContextMenuForRankAnalysis(e.Node.Tag)
+        Me.OnDimensionItemSelected(MySource, e.Node.Tag)
+    End Sub
+
+    ''' <summary>
+    ''' A node dragged from a cube browser is picked first, so that the lists that take it allow the drop, and carries its
+    ''' cube object under its type's name, which a list reads on the drop (the browser's rank analysis drag is left out in 006).
+    ''' </summary>
+    Private Sub OnSourceItemDrag(ByVal MySender As Object, ByVal e As ItemDragEventArgs) Handles mvarDimensionsSource.ItemDrag, mvarMeasureSource.ItemDrag, mvarNamedSetSource.ItemDrag
+        Dim MyNode As TreeNode = CType(e.Item, TreeNode)
+        If MyNode.Tag Is Nothing Then Exit Sub
+        MyNode.TreeView.SelectedNode = MyNode
+        MyNode.TreeView.DoDragDrop(New DataObject(MyNode.Tag.GetType().FullName, MyNode.Tag), DragDropEffects.Copy)
+    End Sub
+
+    ''' <summary>The rows entry of a picked level: the level itself.</summary>
+    Private Sub PrepareExtendedMemberMenuExternal(ByRef MyLevel As Cydalio.Connectors.Olap.Level, ByRef MyMenu As ToolStripMenuItem)
+        MyMenu.DropDownItems.Clear()
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem(MyLevel.Caption, Nothing, AddressOf OnMenuAddToRow) With {.Tag = MyLevel})
+    End Sub
+
+    ''' <summary>The rows entry of a picked member that has children: its children.</summary>
+    Private Sub PrepareExtendedMemberMenuExternal(ByRef MyMember As Cydalio.Connectors.Olap.Member, ByRef MyMenu As ToolStripMenuItem)
+        MyMenu.DropDownItems.Clear()
+        If MyMember.ChildCount <= 0 Then Exit Sub
+        MyMenu.DropDownItems.Add(New ToolStripMenuItem("Children", Nothing, AddressOf OnMenuAddToRow) With {.Tag = New Cydalio.Connectors.Olap.CVMember(MyMember, Cydalio.Olap.Data.MemberOption.Children)})
+    End Sub
 
 End Class

@@ -74,49 +74,6 @@ Partial Public Class DimOlapReport
         MenuAddToMeasureArea.Tag = Nothing
     End Sub
 
-    Friend Sub PrepareContextMenuForRankAnalysis(ByRef MyData As Object)
-        If (PopupMenu Is Nothing) Then
-            PopupMenu = New ContextMenuStrip
-            PopupMenu.Font = New Font("Tahoma", 8.0!, FontStyle.Regular, GraphicsUnit.Point)
-        End If
-
-        If (MenuAddToRows Is Nothing) Then
-            MenuAddToRows = New ToolStripMenuItem("Add to Row Area")
-        End If
-
-        If (MenuAddToColumns Is Nothing) Then
-            MenuAddToColumns = New ToolStripMenuItem("Add to Column Area")
-        End If
-
-        If (MenuAddToStartArea Is Nothing) Then
-            MenuAddToStartArea = New ToolStripMenuItem("Add to Start Area")
-        End If
-
-        If (MenuAddToEndArea Is Nothing) Then
-            MenuAddToEndArea = New ToolStripMenuItem("Add to End Area")
-        End If
-
-        If (MenuAddToFilter Is Nothing) Then
-            MenuAddToFilter = New ToolStripMenuItem("Add to Filter Area")
-        End If
-
-        If (MenuAddToMeasureArea Is Nothing) Then
-            MenuAddToMeasureArea = New ToolStripMenuItem("Add to Measure Area")
-        End If
-
-        MenuAddToRows.Enabled = False
-        MenuAddToStartArea.Enabled = False
-        MenuAddToEndArea.Enabled = False
-        MenuAddToFilter.Enabled = False
-        MenuAddToMeasureArea.Enabled = False
-
-        MenuAddToRows.Tag = Nothing
-        MenuAddToStartArea.Tag = Nothing
-        MenuAddToEndArea.Tag = Nothing
-        MenuAddToFilter.Tag = Nothing
-        MenuAddToMeasureArea.Tag = Nothing
-    End Sub
-
     Public Overrides Sub PrepareContextMenu(ByVal MyParserBuilder As ParserBuilder, ByRef MyData As Object)
         ' Modes other than the four listed prepare no menu.
         Select Case (ReportMode)

@@ -29,6 +29,40 @@ Namespace Win.OLAP
 
         'Events
 
+        Protected Overridable Sub OnDimensionSourceBeforeExpand(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+            Dim bFound As Boolean
+
+            bFound = e.Node Is Nothing
+            If bFound Then Exit Sub
+
+            bFound = e.Node.Tag Is Nothing
+            If bFound Then Exit Sub
+
+            bFound = Not (e.Node.Nodes.Count = 1)
+            If bFound Then Exit Sub
+
+            ' A single child named "_node_Dummy_" marks a node whose children are not loaded yet;
+            ' any other child layout means it was already filled and is left as is.
+            bFound = Not e.Node.Nodes(0).Text.Equals("_node_Dummy_")
+            If bFound Then Exit Sub
+
+            ' The tag type must match Level or Member exactly, so an instance of a derived type
+            ' loads nothing here.
+            Select Case True
+                Case e.Node.Tag.GetType() Is GetType(Level)
+                    ' The placeholder is removed before loading, so each node loads at most once;
+                    ' a second expand finds no dummy and exits above.
+                    e.Node.Nodes.Clear()
+                    Me.OnAddLevelMembers(e.Node)
+
+                Case e.Node.Tag.GetType() Is GetType(Member)
+                    'Add Child Members
+                    e.Node.Nodes.Clear()
+                    Me.OnAddChildMembers(e.Node)
+            End Select
+
+        End Sub
+
         Protected Overridable Sub OnDimensionSourceAfterExpand(ByVal MySender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
             Dim bFound As Boolean = (e.Node Is Nothing)
             If bFound Then

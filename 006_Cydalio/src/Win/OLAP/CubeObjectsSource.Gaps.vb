@@ -116,6 +116,7 @@ Namespace Win.OLAP
                 For Each MyLevel As Level In MyHierarchy.Levels
                     Dim MyLevelNode As New TreeNode(MyLevel.Name, 58, 58)
                     MyLevelNode.Tag = MyLevel
+                    If Me.DisplayDepth = DimensionDisplayDepth.LevelsAndMembers Then MyLevelNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                     MyHierarchyNode.Nodes.Add(MyLevelNode)
                 Next
                 MyNode.Nodes.Add(MyHierarchyNode)
@@ -161,6 +162,7 @@ Namespace Win.OLAP
         Private Sub InitializeComponent()
             Me.PopupMenu = New ContextMenuStrip()
             Me.ContextMenuStrip = Me.PopupMenu
+            AddHandler Me.BeforeExpand, AddressOf OnDimensionSourceBeforeExpand
             AddHandler Me.AfterExpand, AddressOf OnDimensionSourceAfterExpand
             AddHandler Me.Leave, AddressOf OnDimensionSourceLeave
             AddHandler Me.MouseUp, AddressOf OnDimensionSourceMouseUp
@@ -209,6 +211,28 @@ Namespace Win.OLAP
         ''' <summary>Rebuilds the tree from the cube the control now holds (empty without one).</summary>
         Public Sub RefreshCube()
             InitialiseControlState()
+        End Sub
+
+        ''' <summary>
+        ''' A level opened for the first time (OnDimensionSourceBeforeExpand) shows its members, each member with children
+        ''' able to open in turn (OnAddChildMembers).
+        ''' </summary>
+        Protected Sub OnAddLevelMembers(ByVal MyNode As TreeNode)
+            AddMemberNodes(MyNode, mvarCube.Members(CType(MyNode.Tag, Level)))
+        End Sub
+
+        Protected Sub OnAddChildMembers(ByVal MyNode As TreeNode)
+            AddMemberNodes(MyNode, mvarCube.Members(CType(MyNode.Tag, Member)))
+        End Sub
+
+        Private Sub AddMemberNodes(ByVal MyNode As TreeNode, ByVal MyMembers As Members)
+            If MyMembers Is Nothing Then Exit Sub
+            For Each MyMember As Member In MyMembers
+                Dim MyMemberNode As New TreeNode(MyMember.Caption, 82, 82)
+                MyMemberNode.Tag = MyMember
+                If MyMember.ChildCount > 0 Then MyMemberNode.Nodes.Add(New TreeNode("_node_Dummy_"))
+                MyNode.Nodes.Add(MyMemberNode)
+            Next
         End Sub
 
     End Class
