@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from DataRankAnalysis.5.vb.
+' Left out (README): GetDimensions rests on names of another design (NamedSet.Hierarchies, CVMember.Dimension/DimensionName, Measure.DimensionName) and fills dimension names where its caller, the rank analysis designer's add-to menus, compares unique names; the plain version is in DataRankAnalysis.Gaps.vb; moved line for line from DataRankAnalysis.5.vb.
 
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel

@@ -92,6 +92,11 @@ Partial Public Class DialogDesignRankAnalysis
         Me.OnDimensionItemSelected(MySource, e.Node.Tag)
     End Sub
 
+    ''' <summary>A click of either button picks its node first, so that the browser's menu is the clicked node's.</summary>
+    Private Sub OnSourceNodeMouseClick(ByVal MySender As Object, ByVal e As TreeNodeMouseClickEventArgs) Handles mvarDimensionsSource.NodeMouseClick, mvarMeasureSource.NodeMouseClick, mvarNamedSetSource.NodeMouseClick
+        e.Node.TreeView.SelectedNode = e.Node
+    End Sub
+
     ''' <summary>
     ''' A node dragged from a cube browser is picked first, so that the lists that take it allow the drop, and carries its
     ''' cube object under its type's name, which a list reads on the drop (the browser's rank analysis drag is left out in 006).
