@@ -9,7 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' The rank quadrant graph of a rank trend table: the panel holding the table is copied (Copy Panel), a new panel is
 ''' added to its group, and that panel's header menu (PreparePanelHeaderMenus, as the sheet calls it on a header click)
-''' offers the quadrant graph of the copied table, which OnPanelHeaderMenuClick pastes into the new panel.
+''' offers the quadrant graph of the copied table, which OnPanelHeaderMenuClick pastes into the new panel: it plots the
+''' table's members across by their rank, rank 1 furthest right.
 ''' </summary>
 Public Class RankQuadrantGraphTests
     Inherits SampleWindowTests
@@ -33,12 +34,16 @@ Public Class RankQuadrantGraphTests
         MySheets.Add(MySheet)
         mvarWindow.Show()
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
+        Wait()
+        Return mvarWindow.RankTrendTable
+    End Function
+
+    Private Shared Sub Wait()
         For i As Integer = 1 To 200
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Next
-        Return mvarWindow.RankTrendTable
-    End Function
+    End Sub
 
     ''' <summary>A button of the ribbon by its Name, in a group, a drop-down or a tool bar.</summary>
     Private Function RibbonButton(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonButton
@@ -70,6 +75,9 @@ Public Class RankQuadrantGraphTests
         Dim MyGraph As RankQuadrantGraph = Assert.IsType(Of RankQuadrantGraph)(MyPanel.Controls(0))
         Assert.Same(MyTable, MyGraph.RankTrendTable)
         Assert.Equal(MyTable.RSData.RSMembers.Select(Function(m) m.Caption), MyGraph.RSMembers.Select(Function(m) m.Caption))
+        Wait()
+        Dim MyX As Single() = MyGraph.RSMembers.OrderBy(Function(m) m.RelativeRank).Select(Function(m) m.Bounds.X).ToArray()
+        Assert.Equal(MyX.OrderByDescending(Function(x) x).Distinct(), MyX)
     End Sub
 
 End Class
