@@ -1,5 +1,6 @@
 Namespace BIAnalysis.RankStability
-    ' Members of RankQuadrantGraph that its pieces use and that no file holds: written from them.
+    ' Members of RankQuadrantGraph that its pieces use and that no file holds, written from them, and the plain paint
+    ' of its drawing surface.
     Partial Public Class RankQuadrantGraph
 
         ' Set when a change has asked for a redraw.
