@@ -367,6 +367,10 @@ Partial Public Class SolutionFile
 
             InitialiseRepository(fiSolution)
 
+            ' The sheets are emptied, so they are read again from the document just written;
+            ' none held before this call remains.
+            Me.ReportSheets.Clear()
+
             If Me.IsDesignerSolution Then
 
                 ' The Name attribute goes on whatever element RootElement returns. If that is
@@ -381,9 +385,8 @@ Partial Public Class SolutionFile
                     mvarDocument.Save(Me.FullName)
                 End If
 
-                ' Both collections are emptied before LoadDocument runs, so nothing they held
+                ' The parameters are emptied before LoadDocument runs, so nothing they held
                 ' before this call remains in them.
-                Me.ReportSheets.Clear()
                 Me.LinkedParameters.Clear()
                 Call Me.InitialiseDocument()
 

@@ -23,12 +23,14 @@ Partial Public Class AdomdRankTrendTable
     End Sub
 
     ''' <summary>
-    ''' Writes the table's graph queries into a rank quadrant query, in the form ParsePivotGraphs and
-    ''' ParseRankQuadrantGraphs read back.
+    ''' Writes the table's rank analysis (SaveRankData, which ParseQuery reads back) and its graph
+    ''' queries into a rank quadrant query, in the form ParsePivotGraphs and ParseRankQuadrantGraphs
+    ''' read back.
     ''' </summary>
     Public Overrides Sub SaveQuery(MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
         Dim MyQuery As RankQuadrantQuery = TryCast(MySource, RankQuadrantQuery)
         If MyQuery Is Nothing Then Exit Sub
+        Me.SaveRankData(MyQuery)
         Dim MyNode As Xml.XmlNode = MyQuery.PivotGraphsNode
         If MyNode IsNot Nothing Then
             For Each MyGraphQuery As PivotGraphQuery In Me.PivotGraphQueries

@@ -10,31 +10,6 @@ Imports Cydalio.Solutions
 Partial Public Class AdomdRankTrendTable
     Inherits RankTrendTable
 
-    Private Sub New(ByVal MyQuery As Cydalio.Solutions.RankQuadrantQuery)
-        Me.mvarDataSource = MyQuery.DataSource
-        Dim Cancelled As Boolean = Me.ExecuteQuery(MyQuery)
-    End Sub
-
-    Public Shared Function CreateInstance(ByVal MyQuery As Cydalio.Solutions.RankQuadrantQuery) As RankTrendTable
-        Dim rtnValue As RankTrendTable
-        Dim mvarRankTrendTable As AdomdRankTrendTable
-        Dim hasData As Boolean
-
-        mvarRankTrendTable = New AdomdRankTrendTable(MyQuery)
-        ' Tables built from a query always use the brand trend mode.
-        mvarRankTrendTable.QueryUsageType = Solutions.QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
-
-        ' Nothing is returned when running the query left RSData unset.
-        hasData = Not mvarRankTrendTable.RSData Is Nothing
-        If hasData Then
-            rtnValue = mvarRankTrendTable
-        Else
-            rtnValue = Nothing
-        End If
-
-        Return rtnValue
-    End Function
-
     Public Shared Function CreateInstance(ByVal MySource As RankTrendTable) As RankTrendTable
         Dim rtnValue As RankTrendTable
         Dim mvarRankTrendTable As AdomdRankTrendTable

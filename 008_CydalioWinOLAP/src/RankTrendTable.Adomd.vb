@@ -27,6 +27,11 @@ Partial Public Class AdomdRankTrendTable
         mvarDataSource = MyDataSource : mvarRSData = MyRSData
     End Sub
 
+    Private Sub New(ByVal MyQuery As Cydalio.Solutions.RankQuadrantQuery)
+        Me.mvarDataSource = MyQuery.DataSource
+        Dim Cancelled As Boolean = Me.ParseQuery(MyQuery)
+    End Sub
+
 
     Public Shared Function CreateInstance(ByVal MyDataSource As Cydalio.Solutions.DataSource, ByVal MyRSData As RSData, ByVal MyQueryUsageType As Cydalio.Solutions.QueryUsageMode) As RankTrendTable
         Dim rtnValue As RankTrendTable
@@ -49,6 +54,26 @@ Partial Public Class AdomdRankTrendTable
                 Case Else
                     rtnValue = Nothing
             End Select
+        End If
+
+        Return rtnValue
+    End Function
+
+    Public Shared Function CreateInstance(ByVal MyQuery As Cydalio.Solutions.RankQuadrantQuery) As RankTrendTable
+        Dim rtnValue As RankTrendTable
+        Dim mvarRankTrendTable As AdomdRankTrendTable
+        Dim hasData As Boolean
+
+        mvarRankTrendTable = New AdomdRankTrendTable(MyQuery)
+        ' Tables built from a query always use the brand trend mode.
+        mvarRankTrendTable.QueryUsageMode = Solutions.QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand
+
+        ' Nothing is returned when reading the query left RSData unset.
+        hasData = Not mvarRankTrendTable.RSData Is Nothing
+        If hasData Then
+            rtnValue = mvarRankTrendTable
+        Else
+            rtnValue = Nothing
         End If
 
         Return rtnValue

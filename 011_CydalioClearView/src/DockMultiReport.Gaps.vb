@@ -10,11 +10,26 @@ Partial Public Class DockMultiReport
 
     ''' <summary>
     ''' Writes the document's sheets, linked parameters, comments and cascading flag into MySource
-    ''' (its XML is rebuilt and the file written); MySource becomes the document's file.
+    ''' (its XML is rebuilt and the file written), then each panel's query into the query of the
+    ''' file's panel of the same ID (IQuery.SaveQuery: a rank trend table writes its rank analysis)
+    ''' and the file again; MySource becomes the document's file.
     ''' </summary>
     Public Overrides Sub Save(ByRef MySource As Solutions.SolutionFile)
         If MySource Is Nothing Then Exit Sub
         MySource.ReCreateDocument(Me.GetReportSheetTypes(), mvarLinkedParameters, mvarComments, Me.AllowCascading)
+        Dim myReportPanels As List(Of Solutions.ReportPanel) = MySource.ReportSheets.SelectMany(Function(s) s.ReportGroups).SelectMany(Function(g) g.ReportPanels).ToList()
+        For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
+            If mySheet.MainPanel.SmartPanelGroups Is Nothing Then Continue For
+            For Each myViewer As Win.Controls.SmartPanelViewer In mySheet.MainPanel.SmartPanelGroups
+                If myViewer.SmartPanels Is Nothing Then Continue For
+                For Each myPanel As Win.Controls.SmartPanel In myViewer.SmartPanels
+                    If myPanel.Controls.Count = 0 OrElse Not TypeOf myPanel.Controls(0) Is Solutions.IQuery OrElse Not TypeOf myPanel.Tag Is Solutions.ReportPanelType Then Continue For
+                    Dim myReportPanel As Solutions.ReportPanel = myReportPanels.Find(Function(p) p.ID = CType(myPanel.Tag, Solutions.ReportPanelType).ID)
+                    If myReportPanel IsNot Nothing Then CType(myPanel.Controls(0), Solutions.IQuery).SaveQuery(myReportPanel.Tag)
+                Next
+            Next
+        Next
+        MySource.SaveDocument()
         mvarSolutionFile = MySource
     End Sub
 

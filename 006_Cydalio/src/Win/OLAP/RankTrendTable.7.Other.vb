@@ -22,8 +22,9 @@ Imports Cydalio.DBServer
 Namespace Win.OLAP
 Partial Public MustInherit Class RankTrendTable
 
-' Moved out of RankTrendTable.7.vb: members that nothing calls, written against another design of the class
-' (names that exist nowhere in this program).
+' Moved out of RankTrendTable.7.vb: members written against another design of the class (names that exist nowhere
+' in this program). SaveRankData, which AdomdRankTrendTable's SaveQuery calls, is written plainly in
+' RankTrendTable.Report.Gaps.vb.
 
     ''' <summary>
     ''' Writes the rank selection into the query's column, row and filter axis nodes. All four of
