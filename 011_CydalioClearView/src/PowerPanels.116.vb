@@ -283,6 +283,7 @@ Partial Public Class PowerPanels
         Me.CreateLegendMenus()
         Me.CreateGridLineMenus()
         Me.CreateDataLabelElements()
+        Me.CreateAxisMenus()
 
         mvarCmdArgs = MyCmdArgs
 

@@ -41,7 +41,7 @@ Partial Public Class PowerPanels
 
 #Region "| PivotGraph Axis X |"
 
-    Private Sub OnAxisXPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAxisXPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles RTBAxisXRightLeft.Click, RTBAxisXLeftRight.Click, RTBAxisXNone.Click
         Dim GridBar As PivotGraph = Nothing
 
         If MySender Is Nothing Then Exit Sub
@@ -53,22 +53,22 @@ Partial Public Class PowerPanels
 
         ' All three checks are cleared first, so a sender that matches no case still leaves
         ' the menu rebuilt from the chart below.
-        Me.cbMnuXAxisReversed.Checked = False
-        Me.cbMnuXAxisNormal.Checked = False
-        Me.cbMnuXAxisHidden.Checked = False
+        Me.RTBAxisXRightLeft.Checked = False
+        Me.RTBAxisXLeftRight.Checked = False
+        Me.RTBAxisXNone.Checked = False
 
         ' Select Case True runs only the first case whose reference comparison holds, so each
         ' command changes the axis at most once.
         Select Case True
-            Case MySender Is Me.cbMnuXAxisReversed
+            Case MySender Is Me.RTBAxisXRightLeft
                 ' Choosing a direction also shows the axis, so the same command brings back an
                 ' axis that was hidden.
                 Me.PivotGraph.ChartArea.AxisX.Visible = True
                 Me.PivotGraph.ChartArea.AxisX.Reversed = True
-            Case MySender Is Me.cbMnuXAxisNormal
+            Case MySender Is Me.RTBAxisXLeftRight
                 Me.PivotGraph.ChartArea.AxisX.Visible = True
                 Me.PivotGraph.ChartArea.AxisX.Reversed = False
-            Case MySender Is Me.cbMnuXAxisHidden
+            Case MySender Is Me.RTBAxisXNone
                 ' Hiding leaves Reversed as it is. Both direction commands set it explicitly
                 ' when the axis is shown again.
                 Me.PivotGraph.ChartArea.AxisX.Visible = False
@@ -76,12 +76,12 @@ Partial Public Class PowerPanels
 
         ' The checks come from the chart's state, not from the sender, so exactly one of the
         ' three is checked. For example, Visible=True and Reversed=False checks only Normal.
-        Me.cbMnuXAxisReversed.Checked = GridBar.ChartArea.AxisX.Visible AndAlso GridBar.ChartArea.AxisX.Reversed
-        Me.cbMnuXAxisNormal.Checked = GridBar.ChartArea.AxisX.Visible AndAlso Not GridBar.ChartArea.AxisX.Reversed
-        Me.cbMnuXAxisHidden.Checked = Not GridBar.ChartArea.AxisX.Visible
+        Me.RTBAxisXRightLeft.Checked = GridBar.ChartArea.AxisX.Visible AndAlso GridBar.ChartArea.AxisX.Reversed
+        Me.RTBAxisXLeftRight.Checked = GridBar.ChartArea.AxisX.Visible AndAlso Not GridBar.ChartArea.AxisX.Reversed
+        Me.RTBAxisXNone.Checked = Not GridBar.ChartArea.AxisX.Visible
     End Sub
 
-    Private Sub OnAxisXLabels(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAxisXLabels(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles RTBAxisXNoLabels.Click, RTBAxisXLabelsTop.Click, RTBAxisXLabelsBottom.Click
         Dim GridBar As PivotGraph = Nothing
 
         If MySender Is Nothing Then Exit Sub
@@ -91,65 +91,35 @@ Partial Public Class PowerPanels
         If Not GridBar.HasAxisX Then Exit Sub
 
         Select Case True
-            Case MySender Is Me.miXAxisLabelsNone
+            Case MySender Is Me.RTBAxisXNoLabels
                 ' Hiding the labels also removes the tick marks. Compass is left unchanged, so
                 ' the axis keeps its last side.
                 Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.None
                 Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.None
                 Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
-                Me.miXAxisLabelsNone.Checked = True
-            Case MySender Is Me.miXAxisLabelsTop
+                Me.RTBAxisXNoLabels.Checked = True
+            Case MySender Is Me.RTBAxisXLabelsTop
                 Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
                 Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
                 Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
                 ' North places the labels and major ticks above the plot area, and South
                 ' places them below. Minor ticks are always off.
                 Me.PivotGraph.ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.North
-                Me.miXAxisLabelsTop.Checked = True
-            Case MySender Is Me.miXAxisLabelsBottom
+                Me.RTBAxisXLabelsTop.Checked = True
+            Case MySender Is Me.RTBAxisXLabelsBottom
                 Me.PivotGraph.ChartArea.AxisX.TickLabels = C1.Win.C1Chart.TickLabelsEnum.NextToAxis
                 Me.PivotGraph.ChartArea.AxisX.TickMajor = C1.Win.C1Chart.TickMarksEnum.Outside
                 Me.PivotGraph.ChartArea.AxisX.TickMinor = C1.Win.C1Chart.TickMarksEnum.None
                 Me.PivotGraph.ChartArea.AxisX.Compass = C1.Win.C1Chart.CompassEnum.South
-                Me.miXAxisLabelsBottom.Checked = True
+                Me.RTBAxisXLabelsBottom.Checked = True
         End Select
     End Sub
 
-    Private Sub OnAxisXTitle(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Dim GridBar As PivotGraph = Nothing
-        Dim PGraph As Cydalio.Olap.Data.PivotGraphData = Nothing
-
-        If MySender Is Nothing Then Exit Sub
-
-        GridBar = Me.PivotGraph
-        If GridBar Is Nothing Then Exit Sub
-        If Not GridBar.HasAxisX Then Exit Sub
-
-        Me.miXAxisTitleNone.Checked = False
-        Me.miShowXAxisTitle.Checked = False
-
-        Select Case True
-            Case MySender Is Me.miXAxisTitleNone
-                ' An empty Text is what counts as "no title" in the checks below.
-                Me.PivotGraph.ChartArea.AxisX.Text = String.Empty
-            Case MySender Is Me.miShowXAxisTitle
-                ' The title comes from the PivotGraphData held in the window's Tag. When the
-                ' Tag is Nothing, the current text is kept.
-                PGraph = CType(ActiveWindow.Tag, Cydalio.Olap.Data.PivotGraphData)
-                If Not PGraph Is Nothing Then
-                    Me.PivotGraph.ChartArea.AxisX.Text = PGraph.AxisXTitle
-                End If
-        End Select
-
-        ' If the stored AxisXTitle is empty, choosing Show still leaves "None" checked.
-        Me.miXAxisTitleNone.Checked = String.Equals(Me.PivotGraph.ChartArea.AxisX.Text, String.Empty)
-        Me.miShowXAxisTitle.Checked = Not String.Equals(Me.PivotGraph.ChartArea.AxisX.Text, String.Empty)
-    End Sub
 
 #End Region
 
 #Region "| PivotGraph Axis Y |"
-    Private Sub OnAxisYPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAxisYPositon(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles RTBAxisYTopBottom.Click, RTBAxisYBottomTop.Click, RTBAxisYNone.Click
         Dim GridBar As PivotGraph = Nothing
 
         If MySender Is Nothing Then Exit Sub
@@ -158,26 +128,26 @@ Partial Public Class PowerPanels
         If GridBar Is Nothing Then Exit Sub
         If Not GridBar.HasAxisY Then Exit Sub
 
-        Me.cbMnuYAxisReversed.Checked = False
-        Me.cbMnuYAxisNormal.Checked = False
-        Me.cbMnuYAxisHidden.Checked = False
+        Me.RTBAxisYTopBottom.Checked = False
+        Me.RTBAxisYBottomTop.Checked = False
+        Me.RTBAxisYNone.Checked = False
 
         Select Case True
-            Case MySender Is Me.cbMnuYAxisReversed
+            Case MySender Is Me.RTBAxisYTopBottom
                 Me.PivotGraph.ChartArea.AxisY.Visible = True
                 Me.PivotGraph.ChartArea.AxisY.Reversed = True
-            Case MySender Is Me.cbMnuYAxisNormal
+            Case MySender Is Me.RTBAxisYBottomTop
                 Me.PivotGraph.ChartArea.AxisY.Visible = True
                 Me.PivotGraph.ChartArea.AxisY.Reversed = False
-            Case MySender Is Me.cbMnuYAxisHidden
+            Case MySender Is Me.RTBAxisYNone
                 Me.PivotGraph.ChartArea.AxisY.Visible = False
         End Select
 
         ' The checks are derived from the chart the same way as for the X axis, so exactly one
         ' item stays checked.
-        Me.cbMnuYAxisReversed.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Me.PivotGraph.ChartArea.AxisY.Reversed
-        Me.cbMnuYAxisNormal.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Not Me.PivotGraph.ChartArea.AxisY.Reversed
-        Me.cbMnuYAxisHidden.Checked = Not Me.PivotGraph.ChartArea.AxisY.Visible
+        Me.RTBAxisYTopBottom.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Me.PivotGraph.ChartArea.AxisY.Reversed
+        Me.RTBAxisYBottomTop.Checked = Me.PivotGraph.ChartArea.AxisY.Visible AndAlso Not Me.PivotGraph.ChartArea.AxisY.Reversed
+        Me.RTBAxisYNone.Checked = Not Me.PivotGraph.ChartArea.AxisY.Visible
     End Sub
 #End Region
 

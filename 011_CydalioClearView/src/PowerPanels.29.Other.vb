@@ -1,4 +1,4 @@
-' Left out (README): members called by nothing that builds (no handler, interface, InitializeComponent or building caller reaches them) and resting on names of another design; moved line for line from PowerPanels.29.vb.
+' Left out (README): the Y axis title handler, on title buttons RTBAxisYTitle* and PivotGraph.Graph (PivotGraphData.AxisYText) of another design; the axis title menu (PowerPanels.26) makes other buttons; moved line for line from PowerPanels.29.vb.
 
 Imports Cydalio.Common.Constants
 Imports Cydalio.Olap.Data
@@ -13,95 +13,6 @@ Imports Cydalio.Win.OLAP.Source
 Imports Cydalio.Win.Controls.Editors
 
 Partial Public Class PowerPanels
-
- Private Sub OnAxisYLabels(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-
-  If MySender Is Nothing Then
-   Exit Sub
-  End If
-
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
-  ' With no chart, or a hidden one, the axis and the button states stay untouched.
-  If GraphArea Is Nothing Then
-   Exit Sub
-  End If
-  If Not GraphArea.Visible Then
-   Exit Sub
-  End If
-
-  ' Select Case True runs the first branch whose test is true. The tests compare object identity,
-  ' so only these exact buttons match.
-  Select Case True
-   ' Hiding the labels turns off both tick kinds but leaves Compass as it was. A later West or
-   ' East choice sets the side again.
-   Case MySender Is RTBAxisYLabelsNone
-    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.None
-    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.None
-    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.None
-    RTBAxisYLabelsNone.Pressed = True
-   Case MySender Is RTBAxisYLabelsWest
-    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
-    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
-    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
-    Me.PivotGraph.ChartArea.AxisY.Compass = CompassEnum.West
-    RTBAxisYLabelsWest.Pressed = True
-   Case MySender Is RTBAxisYLabelsEast
-    Me.PivotGraph.ChartArea.AxisY.TickLabels = TickLabelsEnum.NextToAxis
-    Me.PivotGraph.ChartArea.AxisY.TickMajor = TickMarksEnum.Outside
-    Me.PivotGraph.ChartArea.AxisY.TickMinor = TickMarksEnum.Outside
-    Me.PivotGraph.ChartArea.AxisY.Compass = CompassEnum.East
-    RTBAxisYLabelsEast.Pressed = True
-  End Select
-
- End Sub
-
- Private Sub OnAxisYLabelsFormat(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-
-  If MySender Is Nothing Then
-   Exit Sub
-  End If
-
-  Dim GraphArea As Cydalio.Win.OLAP.PivotGraph = CType(Me.PivotGraph, Cydalio.Win.OLAP.PivotGraph)
-  If GraphArea Is Nothing Then
-   Exit Sub
-  End If
-  If Not GraphArea.Visible Then
-   Exit Sub
-  End If
-
-  ' Read before anything changes, so the check at the end can tell whether a redraw is needed.
-  Dim CurrentAxisYFormat As Integer
-  CurrentAxisYFormat = GraphArea.GetAxisYFormat()
-
-  ' Clear all four first so that exactly one ends up pressed. A sender matching none of them
-  ' leaves all four cleared and the format unchanged.
-  Me.RTBAxisYFormatDefault.Pressed = False
-  Me.RTBAxisYFormatThousands.Pressed = False
-  Me.RTBAxisYFormatMillions.Pressed = False
-  Me.RTBAxisYFormatBillions.Pressed = False
-
-  Select Case True
-   Case MySender Is Me.RTBAxisYFormatDefault
-    Me.RTBAxisYFormatDefault.Pressed = True
-    ' Scale codes: 0 default, 1 thousands, 2 millions, 3 billions.
-    GraphArea.SetAxisYFormat(0)
-   Case MySender Is Me.RTBAxisYFormatThousands
-    Me.RTBAxisYFormatThousands.Pressed = True
-    GraphArea.SetAxisYFormat(1)
-   Case MySender Is Me.RTBAxisYFormatMillions
-    Me.RTBAxisYFormatMillions.Pressed = True
-    GraphArea.SetAxisYFormat(2)
-   Case MySender Is Me.RTBAxisYFormatBillions
-    Me.RTBAxisYFormatBillions.Pressed = True
-    GraphArea.SetAxisYFormat(3)
-  End Select
-
-  ' Redraw only when the scale code actually changed, so clicking the already active button causes
-  ' no refresh.
-  If CurrentAxisYFormat <> GraphArea.GetAxisYFormat() Then
-   GraphArea.Refresh()
-  End If
- End Sub
 
  Private Sub OnAxisYTitle(ByVal MySender As System.Object, ByVal e As System.EventArgs)
   If MySender Is Nothing Then

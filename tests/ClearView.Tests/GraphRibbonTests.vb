@@ -92,7 +92,7 @@ Public Class GraphRibbonTests
     End Sub
 
     <Fact>
-    Public Sub TheChartAreaMenusShowAndHideTheGraphsLegendGridlinesLabelsAndHeader()
+    Public Sub TheChartAreaAndAxesMenusShowAndHideTheGraphsLegendGridlinesLabelsHeaderAndAxes()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Application.DoEvents()
@@ -109,9 +109,17 @@ Public Class GraphRibbonTests
         RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYMajor").PerformClick()
         MyNorth.PerformClick()
         RibbonItem(Of RibbonToggleButton)(RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphHeader").Items.Cast(Of RibbonItem)(), "RTBHeaderVisible").PerformClick()
+        Dim MyAxes As IEnumerable(Of RibbonItem) = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphAxes").Items.Cast(Of RibbonItem)()
+        Dim MyAxisX As IEnumerable(Of RibbonItem) = RibbonItem(Of RibbonMenu)(MyAxes, "RMAxisX").Items.OfType(Of RibbonToggleGroup)().SelectMany(Function(g) g.Items.Cast(Of RibbonItem)())
+        Dim MyAxisY As IEnumerable(Of RibbonItem) = RibbonItem(Of RibbonMenu)(MyAxes, "RMAxisY").Items.OfType(Of RibbonToggleGroup)().SelectMany(Function(g) g.Items.Cast(Of RibbonItem)())
+        RibbonItem(Of RibbonToggleButton)(MyAxisX, "RTBAxisXNone").PerformClick()
+        RibbonItem(Of RibbonToggleButton)(MyAxisY, "RTBAxisYFormatThousands").PerformClick()
 
         Assert.Equal(Not MyLegendShown, MyGraph.Legend.Visible)
         Assert.Equal(Not MyHeaderShown, MyGraph.Header.Visible)
+        Assert.False(MyGraph.ChartArea.AxisX.Visible)
+        Assert.Equal(1, MyGraph.AxisYFormat)
+        Assert.Equal(CType(1, C1.Win.C1Chart.FormatEnum), MyGraph.ChartArea.AxisY.AnnoFormat)
         Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
         Assert.False(MyGraph.ChartArea.AxisY.GridMinor.Visible)
         Assert.False(RibbonItem(Of RibbonToggleButton)(MyYToggles.Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisYNone").Pressed)

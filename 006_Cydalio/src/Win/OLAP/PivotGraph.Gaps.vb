@@ -129,5 +129,21 @@ Namespace Win.OLAP
             Me.PreparePivotGraphQuery(MyPanel.PanelID)
         End Sub
 
+        ''' <summary>
+        ''' The chart draws its category and value axes: every chart type but the pie (the main window's
+        ''' axis menus read them).
+        ''' </summary>
+        Public ReadOnly Property HasAxisX As Boolean
+            Get
+                Return Me.ChartGroups.Group0 IsNot Nothing AndAlso Me.ChartGroups.Group0.ChartType <> Chart2DTypeEnum.Pie
+            End Get
+        End Property
+
+        Public ReadOnly Property HasAxisY As Boolean
+            Get
+                Return Me.HasAxisX
+            End Get
+        End Property
+
     End Class
 End Namespace
