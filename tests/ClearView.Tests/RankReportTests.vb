@@ -10,7 +10,8 @@ Imports Xunit
 ''' <summary>
 ''' A report whose panel holds a rank trend table, saved into a report file of its solution as the window's Save does
 ''' (the current document's Save into the file the save dialog gives), opens again from that file with the same rank
-''' analysis: the reopened table ranks the same members over the same periods by the same measure.
+''' analysis, in the window's file and in the file read again from its folder: the reopened table ranks the same
+''' members over the same periods by the same measure.
 ''' </summary>
 Public Class RankReportTests
     Inherits SampleWindowTests
@@ -63,6 +64,11 @@ Public Class RankReportTests
         Dim MyReopened As Cydalio.Win.OLAP.RankTrendTable = mvarWindow.RankTrendTable
         Assert.NotSame(MyTable, MyReopened)
         Assert.Equal(MyCells, Cells(MyReopened))
+        ' The file as a later session reads it from its folder holds the same analysis.
+        CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MySource.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Single())
+        Wait()
+        Assert.NotSame(MyReopened, mvarWindow.RankTrendTable)
+        Assert.Equal(MyCells, Cells(mvarWindow.RankTrendTable))
     End Sub
 
 End Class
