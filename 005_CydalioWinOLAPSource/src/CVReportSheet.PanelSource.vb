@@ -3,8 +3,8 @@ Imports Cydalio.Win.Controls
 
 ''' <summary>
 ''' A sheet made from its ReportSheetType (a report file opened, a query executed as a document)
-''' holds in each panel's Tag the ReportPanelType whose Tag is the panel's query: a parser builder
-''' or pivot data (a pivot table), SAData (a segmentation), RSData or a report file's panel holding a
+''' holds in each panel's Tag the ReportPanelType whose Tag is the panel's query: a parser builder,
+''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData (a segmentation), RSData or a report file's panel holding a
 ''' rank query (a rank trend table), SQLData or DAXData (a SQL or DAX table). Each panel gets that
 ''' query, made by the factory the Insert members use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
 ''' did this work over another object model and are left out.
@@ -43,6 +43,8 @@ Partial Public MustInherit Class CVReportSheet
             Case TypeOf MyData Is Cydalio.BIAnalysis.RankStability.RSData
                 Dim MyRSData As Cydalio.BIAnalysis.RankStability.RSData = CType(MyData, Cydalio.BIAnalysis.RankStability.RSData)
                 If MyRSData.DataSource IsNot Nothing Then MyControl = AdomdRankTrendTable.CreateInstance(MyRSData.DataSource, MyRSData, QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand)
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is PivotQuery
+                MyControl = AdomdPivotTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, PivotQuery))
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is RankQuadrantQuery
                 MyControl = AdomdRankTrendTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, RankQuadrantQuery))
             Case TypeOf MyData Is SQLData

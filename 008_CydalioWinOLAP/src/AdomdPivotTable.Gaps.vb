@@ -260,14 +260,14 @@ Partial Public Class AdomdPivotTable
         MyPivotQuery.CurrentMdx = Me.TableMdxCommand()
     End Sub
 
-    ''' <summary>Reads the layout a report file's query holds: its MDX gives the parser builder's cube and the pivot data.</summary>
+    ''' <summary>Reads the layout a report file's query holds: its cube and MDX give the parser builder and the pivot data.</summary>
     Private Function ParseQuery(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery) As Boolean
-        If Me.Cube Is Nothing Then Return False
+        If MyPivotQuery.Cube Is Nothing Then Return False
         Dim MyMdxCommand As String = MyPivotQuery.CurrentMdx
         If String.IsNullOrEmpty(MyMdxCommand) Then MyMdxCommand = MyPivotQuery.OrginalMdx
         If String.IsNullOrEmpty(MyMdxCommand) Then Return False
-        mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(Me.Cube)
-        mvarPivotData = New Cydalio.Olap.Data.PivotData(Me.Cube, MyMdxCommand, False)
+        mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyPivotQuery.Cube)
+        mvarPivotData = New Cydalio.Olap.Data.PivotData(MyPivotQuery.Cube, MyMdxCommand, False)
         Return True
     End Function
 
