@@ -47,6 +47,7 @@ Partial Public Class AdomdPivotGraph
             ' change needs mvarPivotGraphData to be set already.
             If mvarGraph2dType <> value Then
                 mvarGraph2dType = value
+                Me.UpdateChartGroup(Me.ChartGroups.Group0, value)
                 Me.SetStylesForGraph()
             End If
         End Set

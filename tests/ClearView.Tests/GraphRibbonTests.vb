@@ -64,11 +64,14 @@ Public Class GraphRibbonTests
         RibbonItem(Of RibbonButton)(MyPieMenu.Items.Cast(Of RibbonItem)(), "RBGraph2DPie").PerformClick()
 
         Assert.Equal(Graph2dType.Pie2D, MyGraph.Graph2dType)
+        Assert.Equal(C1.Win.C1Chart.Chart2DTypeEnum.Pie, MyGraph.ChartGroups.Group0.ChartType)
 
         Dim MyColumnMenu As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "GraphType2DColumn")
         RibbonItem(Of RibbonButton)(MyColumnMenu.Items.Cast(Of RibbonItem)(), "RBGraph3dColumnClustered").PerformClick()
 
         Assert.Equal(Graph2dType.Column3DClustered, MyGraph.Graph2dType)
+        Assert.Equal(C1.Win.C1Chart.Chart2DTypeEnum.Bar, MyGraph.ChartGroups.Group0.ChartType)
+        Assert.True(MyGraph.ChartGroups.Group0.Use3D)
     End Sub
 
     <Fact>

@@ -1,4 +1,4 @@
-' Left out of the build (pending): written against another design of the class (names that exist nowhere); see README.
+' Left out (README): UpdateChartGroup rests on fit and selector helpers (C1ChartFit, C1ChartSelector, C1GroupFit, IsGroupLabelsExists), a Me.ChartType and saved chart-area margins that no part holds; written plainly in PivotGraph.Chart.Gaps.vb, which the Graph2dType setters call; moved line for line from PivotGraph.2.vb.
 Imports Cydalio.Common
 Imports Cydalio.Common.Dialog
 Imports Cydalio.Common.Enums
@@ -15,8 +15,6 @@ Imports System.Drawing.Printing
 
 Namespace Win.OLAP
     Partial Public MustInherit Class PivotGraph
-
-' Moved out of PivotGraph.2.vb: UpdateChartGroup (private; nothing calls it) sets chart types through fit and selector helpers (C1ChartFit, C1ChartSelector, C1GroupFit) that exist nowhere in this program.
 
         ''' <summary>
         ''' Applies one chart style to a single chart group. It sets the chart type, stacking, 3D,

@@ -130,6 +130,7 @@ Namespace Win.OLAP
                 If IsAxisY2Selected Then
                     If mvarGraph2dType2 <> MyValue Then
                         mvarGraph2dType2 = MyValue
+                        UpdateChartGroup(Me.ChartGroups.Group1, MyValue)
                         SetStylesForGraph()
                     End If
                 Else
@@ -137,6 +138,7 @@ Namespace Win.OLAP
                     ' of the same value do not restyle the chart.
                     If mvarGraph2dType <> MyValue Then
                         mvarGraph2dType = MyValue
+                        UpdateChartGroup(Me.ChartGroups.Group0, MyValue)
                         SetStylesForGraph()
                     End If
                 End If
