@@ -5,8 +5,9 @@ Imports Cydalio.Win.Controls
 ''' A sheet made from its ReportSheetType (a report file opened, a query executed as a document)
 ''' holds in each panel's Tag the ReportPanelType whose Tag is the panel's query: a parser builder,
 ''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData (a segmentation), RSData or a report file's panel holding a
-''' rank query (a rank trend table), SQLData or DAXData (a SQL or DAX table). Each panel gets that
-''' query, made by the factory the Insert members use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
+''' rank query (a rank trend table), SQLData, DAXData or a report file's panel holding a SQL or DAX
+''' query (a SQL or DAX table). Each panel gets that query, made by the factory the Insert members
+''' use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
 ''' did this work over another object model and are left out.
 ''' </summary>
 Partial Public MustInherit Class CVReportSheet
@@ -47,6 +48,10 @@ Partial Public MustInherit Class CVReportSheet
                 MyControl = AdomdPivotTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, PivotQuery))
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is RankQuadrantQuery
                 MyControl = AdomdRankTrendTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, RankQuadrantQuery))
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is SqlQuery
+                MyControl = SQLTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, SqlQuery))
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is DAXQuery
+                MyControl = AdomdDAXTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, DAXQuery))
             Case TypeOf MyData Is SQLData
                 Dim MySQLData As SQLData = CType(MyData, SQLData)
                 If MySQLData.DataSource IsNot Nothing Then MyDataSource = MySQLData.DataSource
