@@ -50,14 +50,14 @@ Partial Public Class CurrentMemberGraph
     End Sub
 
     ''' <summary>
-    ''' The member's series is drawn against its periods: every chart group an XY plot, then the
-    ''' graph's settings, with group 0 stacked.
+    ''' The member's series is drawn against its periods: the graph's settings, then every chart
+    ''' group an XY plot, with group 0 stacked.
     ''' </summary>
     Protected Overrides Sub SetGraphProperties()
+        MyBase.SetGraphProperties()
         For Each MyGroup As C1.Win.C1Chart.ChartGroup In Me.ChartGroups.ChartGroupsCollection
             MyGroup.ChartType = C1.Win.C1Chart.Chart2DTypeEnum.XYPlot
         Next
-        MyBase.SetGraphProperties()
         Me.ChartGroups(0).Stacked = True
     End Sub
 

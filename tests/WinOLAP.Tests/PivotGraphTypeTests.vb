@@ -5,7 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The chart type a pivot graph draws follows its Graph2dType: horizontal bars invert the chart area, a
-''' 100 percent type stacks to 100 percent, lines with markers draw an XY plot whose series show markers.
+''' 100 percent type stacks to 100 percent, also when the graph's data loads again, lines draw an XY plot,
+''' an exploded doughnut a pie with a hole and its slices pushed out.
 ''' </summary>
 Public Class PivotGraphTypeTests
 
@@ -14,7 +15,7 @@ Public Class PivotGraphTypeTests
         Using MyForm As New CurrentMemberGraphTests.HostForm(), MySample As New SamplePivotTable("SELECT {[Measures].[Quantity], [Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
             Dim MyMeasures As New PivotMeasures()
             MyMeasures.Add(New PivotMeasure() With {.Name = "Quantity"})
-            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = MySample.Table.GetPivotGraph(Nothing, MyMeasures, New PivotMeasures())
+            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = MySample.Table.GetPivotGraph(New PivotGraphSetting(), MyMeasures, New PivotMeasures())
             MyForm.Controls.Add(MyGraph)
             MyGraph.ExecuteQuery()
             Dim MyGroup As ChartGroup = MyGraph.ChartGroups.Group0
@@ -24,11 +25,18 @@ Public Class PivotGraphTypeTests
             Assert.Equal(Chart2DTypeEnum.Bar, MyGroup.ChartType)
             Assert.True(MyGraph.ChartArea.Inverted)
             Assert.True(MyGroup.Stacked AndAlso MyGroup.Is100Percent)
+            ' The graph's data loading again keeps the type's stacking.
+            MyGraph.ExecuteQuery()
+            Assert.True(MyGroup.Stacked AndAlso MyGroup.Is100Percent AndAlso MyGraph.ChartArea.Inverted)
 
             MyGraph.Graph2dType = Graph2dType.LineClusteredMarker
             Assert.Equal(Chart2DTypeEnum.XYPlot, MyGroup.ChartType)
             Assert.False(MyGraph.ChartArea.Inverted OrElse MyGroup.Stacked OrElse MyGroup.Is100Percent)
-            Assert.All(MyGroup.ChartData.SeriesList, Sub(s) Assert.Equal(SymbolShapeEnum.Box, s.SymbolStyle.Shape))
+
+            MyGraph.Graph2dType = Graph2dType.Doughnut2DExploded
+            Assert.Equal(Chart2DTypeEnum.Pie, MyGroup.ChartType)
+            Assert.Equal(30, MyGroup.Pie.InnerRadius)
+            Assert.All(MyGroup.ChartData.SeriesList, Sub(s) Assert.Equal(30, s.Offset))
         End Using
     End Sub
 

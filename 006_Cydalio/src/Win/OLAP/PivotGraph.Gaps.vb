@@ -8,7 +8,7 @@ Namespace Win.OLAP
     Partial Public MustInherit Class PivotGraph
 
         ''' <summary>
-        ''' Applies the saved settings to the chart: titles, legend, stacking and the 3D view.
+        ''' Applies the saved settings to the chart: titles, legend, stacking and the 3D view, then the graph's type.
         ''' </summary>
         Protected Overridable Sub SetGraphProperties()
             If Me.PivotGraphSetting Is Nothing Then Exit Sub
@@ -29,6 +29,8 @@ Namespace Win.OLAP
                     Me.ChartArea.PlotArea.View3D.Rotation = .Rotation
                 End With
             End With
+            ' The graph's type decides its chart type, stacking and 3D, as the first commit's SetTypeAndStacking did.
+            UpdateChartGroup(Me.ChartGroups.Group0, mvarGraph2dType)
         End Sub
 
         Private Sub SetTitle(ByVal MyTitle As Title, ByVal MySetting As PivotGraphTitle)
