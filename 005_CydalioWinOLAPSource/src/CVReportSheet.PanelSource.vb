@@ -4,7 +4,8 @@ Imports Cydalio.Win.Controls
 ''' <summary>
 ''' A sheet made from its ReportSheetType (a report file opened, a query executed as a document)
 ''' holds in each panel's Tag the ReportPanelType whose Tag is the panel's query: a parser builder,
-''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData (a segmentation), RSData or a report file's panel holding a
+''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData or a report file's panel holding a
+''' segmentation query (a segmentation), RSData or a report file's panel holding a
 ''' rank query (a rank trend table), SQLData, DAXData or a report file's panel holding a SQL or DAX
 ''' query (a SQL or DAX table). Each panel gets that query, made by the factory the Insert members
 ''' use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
@@ -46,6 +47,8 @@ Partial Public MustInherit Class CVReportSheet
                 If MyRSData.DataSource IsNot Nothing Then MyControl = AdomdRankTrendTable.CreateInstance(MyRSData.DataSource, MyRSData, QueryUsageMode.IndividualRankPeriodTrendOfIndividualPerformanceOfBrand)
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is PivotQuery
                 MyControl = AdomdPivotTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, PivotQuery))
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is SegmentationQuery
+                MyControl = Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl.CreateInstance(CType(CType(MyData, ReportPanel).Tag, SegmentationQuery))
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is RankQuadrantQuery
                 MyControl = AdomdRankTrendTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, RankQuadrantQuery))
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is SqlQuery

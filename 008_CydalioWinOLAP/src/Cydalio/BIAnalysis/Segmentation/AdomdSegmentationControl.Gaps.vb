@@ -194,10 +194,12 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
             Return MyGraph
         End Function
 
-        ''' <summary>Writes the control's graph queries into a segmentation query, as ParsePivotGraphs reads them.</summary>
+        ''' <summary>Writes the control's segmentation (SaveSegmentationData) and its graph queries into a segmentation query, as LoadSegmentationQuery and ParsePivotGraphs read them.</summary>
         Public Overrides Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
             Dim MyQuery As SegmentationQuery = TryCast(MySource, SegmentationQuery)
-            If MyQuery Is Nothing OrElse MyQuery.PivotGraphsNode Is Nothing Then Exit Sub
+            If MyQuery Is Nothing Then Exit Sub
+            Me.SaveSegmentationData(MyQuery)
+            If MyQuery.PivotGraphsNode Is Nothing Then Exit Sub
             Dim MyNode As Xml.XmlNode = MyQuery.PivotGraphsNode
             For Each MyGraphQuery As PivotGraphQuery In Me.PivotGraphQueries
                 Dim MyGraphNode As Xml.XmlNode = MyNode.AppendChild(MyNode.OwnerDocument.CreateElement(GetType(Cydalio.Win.OLAP.PivotGraph).Name))

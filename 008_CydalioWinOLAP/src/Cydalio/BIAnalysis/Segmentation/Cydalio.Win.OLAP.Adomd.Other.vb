@@ -10,12 +10,6 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
     Partial Public Class AdomdSegmentationControl
         Inherits SegmentationControl
 
-        Private Sub New(ByVal MyQuery As Cydalio.Solutions.SegmentationQuery)
-            Call InitializeComponent()
-            mvarDataSource = MyQuery.DataSource
-            Me.LoadSegmentationQuery(MyQuery)
-        End Sub
-
         Public Shared Function CreateInstance(ByVal MySource As SegmentationControl) As SegmentationControl
             Dim MyResult As AdomdSegmentationControl
             Dim MySAData As SAData
@@ -40,18 +34,6 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                 Next
             End If
             Return MyResult
-        End Function
-
-        Public Shared Function CreateInstance(ByVal MyQuery As Cydalio.Solutions.SegmentationQuery) As SegmentationControl
-            Dim MyResult As AdomdSegmentationControl
-
-            MyResult = New AdomdSegmentationControl(MyQuery)
-            ' Returns Nothing when loading the query left no SegmentationQuery, so callers must
-            ' check the result.
-            If MyResult.SegmentationQuery IsNot Nothing Then
-                Return MyResult
-            End If
-            Return Nothing
         End Function
 
 End Class

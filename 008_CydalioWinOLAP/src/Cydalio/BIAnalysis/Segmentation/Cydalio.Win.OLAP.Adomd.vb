@@ -42,6 +42,24 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
         End Function
 
 
+        Private Sub New(ByVal MyQuery As Cydalio.Solutions.SegmentationQuery)
+            Call InitializeComponent()
+            mvarDataSource = MyQuery.DataSource
+            Me.LoadSegmentationQuery(MyQuery)
+        End Sub
+
+        Public Shared Function CreateInstance(ByVal MyQuery As Cydalio.Solutions.SegmentationQuery) As SegmentationControl
+            Dim MyResult As AdomdSegmentationControl
+
+            MyResult = New AdomdSegmentationControl(MyQuery)
+            ' Returns Nothing when loading the query left no SegmentationQuery, so callers must
+            ' check the result.
+            If MyResult.SegmentationQuery IsNot Nothing Then
+                Return MyResult
+            End If
+            Return Nothing
+        End Function
+
 #End Region
 
         Public Overrides ReadOnly Property SAData() As SAData
