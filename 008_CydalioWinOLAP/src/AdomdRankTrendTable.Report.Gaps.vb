@@ -18,35 +18,22 @@ Partial Public Class AdomdRankTrendTable
         If Me.QueryDataSource Is Nothing OrElse Me.QueryDataSource.Cube Is Nothing Then Return False
         Dim MyRSData As New RSData(Me.QueryDataSource)
         For Each MyNode As Xml.XmlNode In MyPivotQuery.AxisMembersNode(PivotAxisIndex.AxisIndexColumn).SelectNodes("AxisMember/*")
-            AddAxisMember(MyRSData.RowData, MyNode, "UniqueName")
+            MyRSData.RowData.AddAxisMember(Me.QueryDataSource.Cube, MyNode)
         Next
         For Each MyNode As Xml.XmlNode In MyPivotQuery.AxisMembersNode(PivotAxisIndex.AxisIndexRow).SelectNodes("AxisMember/*")
             If MyNode.Name = GetType(Cydalio.Connectors.Olap.CVRangeMember).Name Then
-                AddAxisMember(MyRSData.StartMemberData, MyNode, "StartUniqueName")
-                AddAxisMember(MyRSData.EndMemberData, MyNode, "EndUniqueName")
+                MyRSData.StartMemberData.AddAxisMember(Me.QueryDataSource.Cube, MyNode, "StartUniqueName")
+                MyRSData.EndMemberData.AddAxisMember(Me.QueryDataSource.Cube, MyNode, "EndUniqueName")
             Else
-                AddAxisMember(MyRSData.MeasureData, MyNode, "UniqueName")
+                MyRSData.MeasureData.AddAxisMember(Me.QueryDataSource.Cube, MyNode)
             End If
         Next
         For Each MyNode As Xml.XmlNode In MyPivotQuery.AxisMembersNode(PivotAxisIndex.AxisIndexFilter).SelectNodes("AxisMember/*")
-            AddAxisMember(MyRSData.FilterData, MyNode, "UniqueName")
+            MyRSData.FilterData.AddAxisMember(Me.QueryDataSource.Cube, MyNode)
         Next
         If MyRSData.Measure Is Nothing OrElse MyRSData.RowData.Count = 0 OrElse MyRSData.RangeMember Is Nothing Then Return False
         mvarRSData = MyRSData
         Return True
     End Function
-
-    ''' <summary>The cube's level, measure or member (by the element's name) of the unique name the element holds.</summary>
-    Private Sub AddAxisMember(ByVal MyObjects As ParserObjects, ByVal MyNode As Xml.XmlNode, ByVal MyUniqueName As String)
-        If MyNode(MyUniqueName) Is Nothing Then Exit Sub
-        Dim MyName As String = MyNode(MyUniqueName).InnerText
-        Dim MyObject As Object
-        Select Case MyNode.Name
-            Case GetType(Cydalio.Connectors.Olap.Level).Name : MyObject = Me.QueryDataSource.Cube.LevelFromUniqueName(MyName)
-            Case GetType(Cydalio.Connectors.Olap.Measure).Name : MyObject = Me.QueryDataSource.Cube.Measures(MyName)
-            Case Else : MyObject = Me.QueryDataSource.Cube.MemberFromUniqueName(MyName)
-        End Select
-        If MyObject IsNot Nothing Then MyObjects.Add(New ParserObject(MyObject))
-    End Sub
 
 End Class

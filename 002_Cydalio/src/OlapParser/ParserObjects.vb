@@ -1,5 +1,5 @@
 Namespace OlapParser
-Public Class ParserObjects
+Partial Public Class ParserObjects
     Inherits List(Of Cydalio.OlapParser.ParserObject)
 
     ''' <summary>

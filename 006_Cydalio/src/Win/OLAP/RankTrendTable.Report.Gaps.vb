@@ -16,16 +16,9 @@ Namespace Win.OLAP
             If Me.RSData Is Nothing Then Exit Sub
             Dim MyRows As New List(Of ParserObject)(Me.RSData.MeasureData)
             If Me.RSData.RangeMember IsNot Nothing Then MyRows.Add(New ParserObject(Me.RSData.RangeMember))
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexColumn), Me.RSData.RowData)
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexRow), MyRows)
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexFilter), Me.RSData.FilterData)
-        End Sub
-
-        Private Shared Sub SaveAxisMembers(ByVal MyNode As Xml.XmlNode, ByVal MyObjects As List(Of ParserObject))
-            MyNode.RemoveAll()
-            For Each MyObject As ParserObject In MyObjects
-                MyNode.AppendChild(MyNode.OwnerDocument.CreateElement("AxisMember")).InnerXml = MyObject.GetXMLString()
-            Next
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexColumn), Me.RSData.RowData)
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexRow), MyRows)
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexFilter), Me.RSData.FilterData)
         End Sub
 
     End Class

@@ -25,16 +25,9 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
         ''' </summary>
         Private Sub SaveSegmentationData(ByVal MyQuery As SegmentationQuery)
             If Me.SAData Is Nothing Then Exit Sub
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexColumn), Me.SAData.MemberData)
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexRow), Me.SAData.MeasureData)
-            SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexFilter), Me.SAData.FilterData)
-        End Sub
-
-        Private Shared Sub SaveAxisMembers(ByVal MyNode As Xml.XmlNode, ByVal MyObjects As ParserObjects)
-            MyNode.RemoveAll()
-            For Each MyObject As ParserObject In MyObjects
-                MyNode.AppendChild(MyNode.OwnerDocument.CreateElement("AxisMember")).InnerXml = MyObject.GetXMLString()
-            Next
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexColumn), Me.SAData.MemberData)
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexRow), Me.SAData.MeasureData)
+            ParserObjects.SaveAxisMembers(MyQuery.AxisMembersNode(PivotAxisIndex.AxisIndexFilter), Me.SAData.FilterData)
         End Sub
 
         ''' <summary>
@@ -55,18 +48,10 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
             mvarSegmentationQuery = MyQuery
         End Sub
 
-        ''' <summary>The cube's level, measure or member (by each element's name) of the unique names the axis holds.</summary>
+        ''' <summary>Adds the cube's objects of each AxisMember element the axis node holds.</summary>
         Private Sub AddAxisMembers(ByVal MyObjects As ParserObjects, ByVal MyAxisNode As Xml.XmlNode)
             For Each MyNode As Xml.XmlNode In MyAxisNode.SelectNodes("AxisMember/*")
-                If MyNode("UniqueName") Is Nothing Then Continue For
-                Dim MyName As String = MyNode("UniqueName").InnerText
-                Dim MyObject As Object
-                Select Case MyNode.Name
-                    Case GetType(Cydalio.Connectors.Olap.Level).Name : MyObject = mvarDataSource.Cube.LevelFromUniqueName(MyName)
-                    Case GetType(Cydalio.Connectors.Olap.Measure).Name : MyObject = mvarDataSource.Cube.Measures(MyName)
-                    Case Else : MyObject = mvarDataSource.Cube.MemberFromUniqueName(MyName)
-                End Select
-                If MyObject IsNot Nothing Then MyObjects.Add(New ParserObject(MyObject))
+                MyObjects.AddAxisMember(mvarDataSource.Cube, MyNode)
             Next
         End Sub
 
