@@ -18,16 +18,7 @@ Public Class FunctionsRibbonTests
     Private Function OpenTable() As PivotTable
         Dim MySource As DataSource = SampleSource()
         Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity], [Measures].[Cost]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
-        Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
-        Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyData, "PowerPanel 1")
-        MyPanel.DataSource = MySource
-        MyGroup.ReportPanelTypes.Add(MyPanel)
-        MySheet.ReportGroupTypes.Add(MyGroup)
-        MySheets.Add(MySheet)
-        mvarWindow.Show()
-        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        ExecuteReport(MySource, MyData)
         For i As Integer = 1 To 200
             Application.DoEvents()
             Threading.Thread.Sleep(10)

@@ -27,6 +27,23 @@ Public MustInherit Class SampleWindowTests
         Return New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
     End Function
 
+    ''' <summary>
+    ''' Shows the window and executes in it a report of one sheet, one group and one MDX panel holding the query (pivot
+    ''' data or a query builder) on the data source, as the Solutions explorer's new OLAP query makes it.
+    ''' </summary>
+    Protected Sub ExecuteReport(ByVal MySource As DataSource, ByVal MyQuery As Object)
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyQuery, "PowerPanel 1")
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+    End Sub
+
     Friend Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
         Dim MyFound As New List(Of T)
         For Each MyChild As Control In MyParent.Controls

@@ -20,16 +20,7 @@ Public Class SegmentationRibbonTests
         MyData.MemberData.Add(New ParserObject(MySource.Cube.MemberFromUniqueName("[Product].[Product].[Category].&[Bikes]")))
         MyData.MeasureData.Add(New ParserObject(MySource.Cube.Measures("[Measures].[Sales Amount]")))
         MyData.DataSource = MySource
-        Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
-        Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, MyData, "PowerPanel 1")
-        MyPanel.DataSource = MySource
-        MyGroup.ReportPanelTypes.Add(MyPanel)
-        MySheet.ReportGroupTypes.Add(MyGroup)
-        MySheets.Add(MySheet)
-        mvarWindow.Show()
-        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        ExecuteReport(MySource, MyData)
         Application.DoEvents()
         Dim MyControl As SegmentationControl = mvarWindow.SegmentationControl
         Assert.Equal(SANodeSizeEnum.Small, MyControl.SANodeSize)

@@ -31,16 +31,7 @@ Public Class SnapshotRibbonTests
     ''' <summary>A report of 2023's quantities by product, its snapshot taken, then showing 2024's.</summary>
     Private Sub CompareTwoYears()
         Dim MySource As DataSource = SampleSource()
-        Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
-        Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, New PivotData(MySource.Cube, Query.Replace("YEAR", "2023")), "PowerPanel 1")
-        MyPanel.DataSource = MySource
-        MyGroup.ReportPanelTypes.Add(MyPanel)
-        MySheet.ReportGroupTypes.Add(MyGroup)
-        MySheets.Add(MySheet)
-        mvarWindow.Show()
-        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        ExecuteReport(MySource, New PivotData(MySource.Cube, Query.Replace("YEAR", "2023")))
         Wait(Function() mvarWindow.PivotTable IsNot Nothing AndAlso mvarWindow.PivotTable.Rows.Count > 2)
         mvarTable = mvarWindow.PivotTable
         mvarColumn = mvarTable.Cols.Fixed
