@@ -19,10 +19,7 @@ Public Class ExceptionRibbonTests
         Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
         ExecuteReport(MySource, MyData)
         Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait()
         Dim MyColumn As Integer = MyTable.Cols.Fixed
         Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
         Assert.True(MyRows.Length > 2)

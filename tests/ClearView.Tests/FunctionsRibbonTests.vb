@@ -19,10 +19,7 @@ Public Class FunctionsRibbonTests
         Dim MySource As DataSource = SampleSource()
         Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity], [Measures].[Cost]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
         ExecuteReport(MySource, MyData)
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait()
         Return mvarWindow.PivotTable
     End Function
 

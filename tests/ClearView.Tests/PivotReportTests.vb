@@ -14,12 +14,6 @@ Imports Xunit
 Public Class PivotReportTests
     Inherits SampleWindowTests
 
-    Private Shared Sub Wait()
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
-    End Sub
 
     Private Shared Function Cells(ByVal MyTable As Cydalio.Win.OLAP.PivotTable) As String()
         Return Enumerable.Range(0, MyTable.Rows.Count).SelectMany(Function(r) Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c)))).ToArray()

@@ -83,10 +83,7 @@ Public Class RankDesignerTests
         MySheets.Add(MySheet)
         mvarWindow.Show()
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait()
 
         Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = mvarWindow.RankTrendTable
         Assert.Equal({"Sales Amount", "Q1 2023", "Q2 2023", "Q3 2023", "Q4 2023"}, Enumerable.Range(0, 5).Select(Function(c) CStr(MyTable(0, c))).ToArray())

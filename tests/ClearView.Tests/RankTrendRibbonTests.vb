@@ -16,34 +16,6 @@ Public Class RankTrendRibbonTests
     Inherits SampleWindowTests
 
     ''' <summary>The product categories ranked by their sales in each quarter of 2023, run as the Solutions explorer's CreateRankAnalysis runs it.</summary>
-    Private Function OpenRankAnalysis() As Cydalio.Win.OLAP.RankTrendTable
-        Dim MySource As DataSource = SampleSource()
-        Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
-        Dim MyData As New RSData(MySource)
-        MyData.MeasureData.Add(New ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
-        MyData.RowData.Add(New ParserObject(MyCube.Dimensions("[Product]").Hierarchies(0).Levels(1)))
-        MyData.StartMemberData.Add(New ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q1]")))
-        MyData.EndMemberData.Add(New ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q4]")))
-        Dim MySheets As New ReportSheetTypes
-        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
-        Dim MyGroup As New ReportGroupType("Group 1")
-        Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankStabilityQuery, MyData, "PowerPanel 1", QueryUsageMode.Normal)
-        MyPanel.DataSource = MySource
-        MyGroup.ReportPanelTypes.Add(MyPanel)
-        MySheet.ReportGroupTypes.Add(MyGroup)
-        MySheets.Add(MySheet)
-        mvarWindow.Show()
-        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
-        Wait()
-        Return mvarWindow.RankTrendTable
-    End Function
-
-    Private Shared Sub Wait()
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
-    End Sub
 
     Private Function RankTrendTab() As C1.Win.C1Ribbon.RibbonTab
         Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()

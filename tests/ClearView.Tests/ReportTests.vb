@@ -30,10 +30,7 @@ Public Class ReportTests
         mvarWindow.Show()
         Application.DoEvents()
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait()
         Dim MyTables As New List(Of Control)
         Dim MyStack As New Stack(Of Control)({mvarWindow})
         While MyStack.Count > 0

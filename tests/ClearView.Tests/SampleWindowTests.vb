@@ -44,6 +44,40 @@ Public MustInherit Class SampleWindowTests
         CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
     End Sub
 
+    ''' <summary>Lets the window run its queries and paint for two seconds.</summary>
+    Protected Shared Sub Wait()
+        For i As Integer = 1 To 200
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Executes in the window a report of one rank analysis panel (as the rank analysis designer makes it): Sales Amount of
+    ''' the product categories from the first to the last quarter of 2023; returns the window's rank trend table.
+    ''' </summary>
+    Protected Function OpenRankAnalysis() As Cydalio.Win.OLAP.RankTrendTable
+        Dim MySource As DataSource = SampleSource()
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
+        Dim MyData As New Cydalio.BIAnalysis.RankStability.RSData(MySource)
+        MyData.MeasureData.Add(New Cydalio.OlapParser.ParserObject(MyCube.Measures("[Measures].[Sales Amount]")))
+        MyData.RowData.Add(New Cydalio.OlapParser.ParserObject(MyCube.Dimensions("[Product]").Hierarchies(0).Levels(1)))
+        MyData.StartMemberData.Add(New Cydalio.OlapParser.ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q1]")))
+        MyData.EndMemberData.Add(New Cydalio.OlapParser.ParserObject(MyCube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q4]")))
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        Dim MyPanel As New ReportPanelType(QueryTypeEnum.RankStabilityQuery, MyData, "PowerPanel 1", QueryUsageMode.Normal)
+        MyPanel.DataSource = MySource
+        MyGroup.ReportPanelTypes.Add(MyPanel)
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
+        Wait()
+        Return mvarWindow.RankTrendTable
+    End Function
+
     Friend Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
         Dim MyFound As New List(Of T)
         For Each MyChild As Control In MyParent.Controls

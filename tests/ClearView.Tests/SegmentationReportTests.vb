@@ -15,12 +15,6 @@ Imports Xunit
 Public Class SegmentationReportTests
     Inherits SampleWindowTests
 
-    Private Shared Sub Wait()
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
-    End Sub
 
     Private Shared Function Segments(ByVal MyControl As SegmentationControl) As String()
         Dim MySegmentation As New Cydalio.Olap.Data.Segmentation(New Cydalio.Olap.Data.PivotMeasure())

@@ -20,7 +20,7 @@ Public Class SnapshotRibbonTests
     Private mvarCurrent As Double()
     Private mvarGroups As List(Of C1.Win.C1Ribbon.RibbonGroup)
 
-    Private Shared Sub Wait(ByVal MyDone As Func(Of Boolean))
+    Private Overloads Shared Sub Wait(ByVal MyDone As Func(Of Boolean))
         For i As Integer = 1 To 1000
             Application.DoEvents()
             If MyDone() Then Exit For

@@ -18,10 +18,7 @@ Public Class TableStyleRibbonTests
         Dim MySource As DataSource = SampleSource()
         Dim MyData As New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]")
         ExecuteReport(MySource, MyData)
-        For i As Integer = 1 To 200
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
+        Wait()
         Return mvarWindow.PivotTable
     End Function
 
