@@ -93,8 +93,8 @@ Namespace Global.Cydalio.ClearView
                     If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                         MyQueryPanel = CType(MySender.Parent, SmartPanel)
 
-                        ' Controls(0) of the panel acts as the overlay shown while a query runs.
-                        ' The end-of-query branch below hides it again.
+                        ' Controls(0) of the panel is its table, shown while a query runs.
+                        ' The end-of-query branch below keeps it shown with the result.
                         If MyQueryPanel.Controls.Count > 0 And Not MyQueryPanel.Controls(0).Visible Then
                             MyQueryPanel.Controls(0).Visible = True
                         End If
@@ -103,20 +103,20 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.BeginExecute
                     SetPanelProgress(My.Resources.Executing & "...", True)
 
-                ' Refresh shares this branch with EndQuery, so the overlay is hidden and the
+                ' Refresh shares this branch with EndQuery, so the table stays shown and the
                 ' status is set to Ready. On an executed sheet the third pass then overwrites that
                 ' status with the Refreshing text.
                 Case PivotTableEvents.ExecutionCompleted, PivotTableEvents.ExecutionError, PivotTableEvents.ExecutionCancelled, PivotTableEvents.Refresh
                     If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                         MyResultPanel = CType(MySender.Parent, SmartPanel)
 
-                        If MyResultPanel.Controls.Count > 0 And MyResultPanel.Controls(0).Visible Then
-                            MyResultPanel.Controls(0).Visible = False
+                        If MyResultPanel.Controls.Count > 0 And Not MyResultPanel.Controls(0).Visible Then
+                            MyResultPanel.Controls(0).Visible = True
                         End If
                     End If
 
                     ' Only data of exactly ApplicationError is shown in the panel. Any other error
-                    ' data just hides the overlay and resets the status.
+                    ' data just resets the status.
                     If MyProperty = PivotTableEvents.ExecutionError Then
                         If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(Common.ErrorInfo.ApplicationError) Then
                             If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
