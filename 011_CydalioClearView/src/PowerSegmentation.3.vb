@@ -16,13 +16,13 @@ ILocalization, ILicense, IImageList, IColorSchema
         AddHandler Me.KeyDown, AddressOf DialogPopupCreateFile_KeyDown
         Me.InitialiseRibbon()
         mvarFirstPass = True
-        Me.InitialiseExplorers()
         mvarCaller = MyCaller
         Me.KeyPreview = True
         mvarDataSource = MyDataSource
         mvarCube = CType(MyDataSource.Cube, Cube)
         ' The parser builder takes the cube, so mvarCube has to be assigned first.
         mvarParserBuilder = New OlapParser.ParserBuilder(mvarCube)
+        Me.InitialiseExplorers()
         ' Save starts disabled; this constructor never enables it.
         Me.MenuSave.Enabled = False
         Me.SetStatusBarMenus()

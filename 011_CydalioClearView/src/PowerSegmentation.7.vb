@@ -70,6 +70,7 @@ Partial Public Class PowerSegmentation
     End Sub
 
     Public Sub InitialiseExplorers() Implements IStatusBar.InitialiseExplorers
+        If Me.Cube IsNot Nothing Then Me.PlaceExplorers()
     End Sub
 
 

@@ -256,15 +256,17 @@ Public Class SAData
                 Return myMdx
             End If
 
-            ' Entries are taken only when the runtime type is exactly Member, so other server
-            ' objects are skipped. The chosen members are cross-joined, for example "{m1}| *
-            ' |{m2}|".
+            ' Entries are taken only when the runtime type is exactly Member or Level (whose members
+            ' are segmented), so other server objects are skipped. The chosen members are
+            ' cross-joined, for example "{m1}| * |{m2}|".
             For Each Data As ParserObject In Me.MemberData
                 If Data.ServerObject IsNot Nothing AndAlso Data.ServerObject.GetType Is GetType(Cydalio.Connectors.Olap.Member) Then
                     If myAxisMdx <> "" Then
                         myAxisMdx = myAxisMdx & " * |"
                     End If
                     myAxisMdx = myAxisMdx & "{" & CType(Data.ServerObject, Cydalio.Connectors.Olap.Member).UniqueName & "}|"
+                ElseIf Data.ServerObject IsNot Nothing AndAlso Data.ServerObject.GetType Is GetType(Cydalio.Connectors.Olap.Level) Then
+                    myAxisMdx = myAxisMdx & If(myAxisMdx <> "", " * |", "") & "{" & CType(Data.ServerObject, Cydalio.Connectors.Olap.Level).UniqueName & ".Members}|"
                 End If
             Next
 

@@ -1,0 +1,67 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.BIAnalysis.Segmentation
+Imports Cydalio.ClearView
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The segmentation designer (PowerSegmentation) as a data source's New Segmentation Analysis opens it over the sample
+''' cube: a node picked in its cube browsers gets the add-to menus, whose items fill the rows and measure lists; Accept
+''' gives the segmentation the window runs, its segments the members of the chosen level with their sums.
+''' </summary>
+Public Class SegmentationDesignerTests
+    Inherits SampleWindowTests
+
+    Private Shared Function FindNode(ByVal MyNodes As TreeNodeCollection, ByVal MyText As String) As TreeNode
+        For Each MyNode As TreeNode In MyNodes
+            If MyNode.Text = MyText Then Return MyNode
+            If MyNode.Text = "_node_Dummy_" Then Continue For
+            MyNode.Expand()
+            Dim MyFound As TreeNode = FindNode(MyNode.Nodes, MyText)
+            If MyFound IsNot Nothing Then Return MyFound
+            MyNode.Collapse()
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Sub AddFromBrowser(ByVal MySource As DimOlapReport, ByVal MyText As String, ByVal MyMenu As Func(Of DimOlapReport, ToolStripMenuItem))
+        MySource.SelectedNode = FindNode(MySource.Nodes, MyText)
+        Assert.True(MyMenu(MySource).Enabled)
+        MyMenu(MySource).DropDownItems(0).PerformClick()
+    End Sub
+
+    Private Shared Function ButtonOK(ByVal MyDialog As Form) As C1.Win.C1Ribbon.RibbonItem
+        Return FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = "ButtonOK")
+    End Function
+
+    <Fact>
+    Public Sub TheDesignersAddToMenusMakeTheSegmentationTheWindowRuns()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyOkStates As New List(Of Boolean)
+        Dim MyTimer As New Timer() With {.Interval = 50}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As PowerSegmentation = Application.OpenForms.OfType(Of PowerSegmentation)().FirstOrDefault()
+                                     If MyDialog Is Nothing Then Exit Sub
+                                     MyTimer.Stop()
+                                     AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
+                                     MyOkStates.Add(ButtonOK(MyDialog).Enabled)
+                                     AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
+                                     MyOkStates.Add(ButtonOK(MyDialog).Enabled)
+                                     ButtonOK(MyDialog).PerformClick()
+                                 End Sub
+        MyTimer.Start()
+        mvarWindow.Show()
+
+        GetType(SolutionSource).GetMethod("CreateSegmentationAnalysis", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(DataSource)}, Nothing).Invoke(mvarWindow.SolutionSource, {MySource})
+        MyTimer.Dispose()
+        Wait()
+
+        Assert.Equal({False, True}, MyOkStates.ToArray())
+        Dim MySegmentation As New Cydalio.Olap.Data.Segmentation(New Cydalio.Olap.Data.PivotMeasure())
+        mvarWindow.SegmentationControl.RunSegmentation(MySegmentation)
+        Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption & "=" & c.Value).ToArray())
+    End Sub
+
+End Class
