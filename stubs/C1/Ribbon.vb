@@ -1422,6 +1422,14 @@ Namespace C1.Win.C1Ribbon
                 BackColor = value
             End Set
         End Property
+        ''' <summary>
+        ''' A dialog that hides itself (its Accept or Cancel handler calls Hide) ends as a closed one: under Mono only
+        ''' a closed modal form gives its owner back its input, so a hidden one left the main window disabled.
+        ''' </summary>
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Visible AndAlso Modal Then Close()
+        End Sub
     End Class
 
 End Namespace
