@@ -8,7 +8,7 @@ Partial Class CommentExplorer
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.FontDialog1 = New System.Windows.Forms.FontDialog()
-        Me.MainMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.PopupMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
@@ -43,10 +43,10 @@ Partial Class CommentExplorer
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'MainMenu
+        'PopupMenu
         '
-        Me.MainMenu.Name = "PopupMenu"
-        Me.MainMenu.Size = New System.Drawing.Size(61, 4)
+        Me.PopupMenu.Name = "PopupMenu"
+        Me.PopupMenu.Size = New System.Drawing.Size(61, 4)
         '
         'OpenFileDialog1
         '
@@ -247,7 +247,6 @@ Partial Class CommentExplorer
         Me.PerformLayout()
 
     End Sub
-    Private WithEvents MainMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Private WithEvents RTBComments As CPRichTextBox
 End Class

@@ -71,6 +71,7 @@ Partial Public Class CommentExplorer
             PrepareToolButton(Me.TSButtonItalic, MyIcon)
             MyS.Close()
             Me.PopupMenu.Items.Add(New ToolStripMenuItem(My.Resources.MenuItalicString))
+            Me.PopupMenu.Items.Add(New ToolStripSeparator())
             CType(Me.PopupMenu.Items(2), ToolStripMenuItem).ShortcutKeys = CType((Keys.Control Or Keys.I), Keys)
             PrepareMenuItem(CType(Me.PopupMenu.Items(2), ToolStripMenuItem), MyIcon)
 
@@ -132,9 +133,9 @@ Partial Public Class CommentExplorer
             Me.MenuBackColor = New System.Windows.Forms.ToolStripMenuItem(My.Resources.MenuBackColorString)
             MyS = MyAssembly.GetManifestResourceStream("PowerPanels.BackColor.ico")
             MyIcon = New Icon(MyS)
-            MyIcon.Dispose()
             MyS.Close()
             PrepareMenuItem(Me.MenuBackColor, MyIcon)
+            MyIcon.Dispose()
             Me.PopupMenu.Items.Add(MenuBackColor)
 
             Me.MenuPaste = New ToolStripMenuItem(My.Resources.MenuPasteString)

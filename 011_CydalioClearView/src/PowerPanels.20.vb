@@ -199,12 +199,12 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' Shows an analysis on the ribbon: its balance value button and low and high segment buttons
-    ''' pressed and its reference, low and high area colours (a new analysis takes the parameters
-    ''' the ribbon shows instead); then its ranges are built from the ribbon (InitialiseDistribution).
+    ''' pressed (a new analysis takes the parameters the ribbon shows instead) and its reference, low
+    ''' and high area colours; then its ranges are built from the ribbon (InitialiseDistribution).
     ''' </summary>
     Private Sub SetDistributionAnalysis(ByVal MyDistributionAnalysis As IDistributionAnalysis, ByVal MyIsNew As Boolean)
+        mvarFirstPass = True
         If Not MyIsNew Then
-            mvarFirstPass = True
             Dim myButtons As RibbonToggleButton() = Me.DistributionParameterButtons()
             Dim myTypes As BalanceValueTypeEnum() = Me.DistributionParameterTypes()
             For i As Integer = 0 To myButtons.Length - 1
@@ -216,11 +216,11 @@ Partial Public Class PowerPanels
                 myLowButtons(i).Pressed = (MyDistributionAnalysis.LowSegments = 5 * (i + 1))
                 myHighButtons(i).Pressed = (MyDistributionAnalysis.HighSegments = 5 * (i + 1))
             Next
-            RCPReferenceColor.Color = MyDistributionAnalysis.ReferenceColor
-            RCPLowAreaColor.Color = MyDistributionAnalysis.LowColor
-            RCPHighAreaColor.Color = MyDistributionAnalysis.HighColor
-            mvarFirstPass = False
         End If
+        RCPReferenceColor.Color = MyDistributionAnalysis.ReferenceColor
+        RCPLowAreaColor.Color = MyDistributionAnalysis.LowColor
+        RCPHighAreaColor.Color = MyDistributionAnalysis.HighColor
+        mvarFirstPass = False
         Me.InitialiseDistribution()
     End Sub
 End Class

@@ -125,7 +125,7 @@ Public Class DistributionRibbonTests
     End Function
 
     ''' <summary>Clicks the measure button and, in the measure dialog it opens, double-clicks the listed measure.</summary>
-    Private Sub ChooseTheMeasureInItsDialog(ByVal MyButton As C1.Win.C1Ribbon.RibbonItem)
+    Friend Shared Sub ChooseTheMeasureInItsDialog(ByVal MyButton As C1.Win.C1Ribbon.RibbonItem)
         Dim MyTicks As Integer = 0
         Dim MyTimer As New Timer With {.Interval = 100}
         AddHandler MyTimer.Tick, Sub()

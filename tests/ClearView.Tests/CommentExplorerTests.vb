@@ -1,0 +1,64 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>The ribbon items of the main window, those inside menus, tool bars and toggle groups too, found by name.</summary>
+Friend Module WindowRibbon
+
+    Friend Function Item(Of T As RibbonItem)(ByVal MyWindow As PowerPanels, ByVal MyName As String) As T
+        Dim MyPending As New Queue(Of RibbonItem)(SampleWindowTests.FindAll(Of C1Ribbon)(MyWindow).Single().Tabs.Cast(Of RibbonTab)().SelectMany(Function(b) b.Groups.Cast(Of RibbonGroup)()).SelectMany(Function(g) g.Items.Cast(Of RibbonItem)()))
+        While MyPending.Count > 0
+            Dim MyItem As RibbonItem = MyPending.Dequeue()
+            If MyItem.Name = MyName Then Return CType(MyItem, T)
+            If TypeOf MyItem Is RibbonItemContainer Then
+                For Each MyChild As RibbonItem In CType(MyItem, RibbonItemContainer).Items
+                    MyPending.Enqueue(MyChild)
+                Next
+            End If
+        End While
+        Throw New KeyNotFoundException(MyName)
+    End Function
+
+End Module
+
+''' <summary>
+''' The Show Comments button opens the comments explorer on the current report: what is typed there and saved with its
+''' File menu's Save goes with the report into its report file and shows again when the report opens anew; New clears it.
+''' </summary>
+Public Class CommentExplorerTests
+    Inherits SampleWindowTests
+
+    Private Shared Function Menu(ByVal MyExplorer As CommentExplorer, ByVal MyName As String) As ToolStripItem
+        Return FindAll(Of MenuStrip)(MyExplorer).Single().Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) m.DropDownItems.Cast(Of ToolStripItem)()).Single(Function(i) i.Name = MyName)
+    End Function
+
+    <Fact>
+    Public Sub ACommentSavedInTheExplorerOpensAgainWithTheReport()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBShowComments").PerformClick()
+        Dim MyExplorer As CommentExplorer = mvarWindow.CommentExplorer
+        Assert.True(MyExplorer.Visible)
+        FindAll(Of RichTextBox)(MyExplorer).Single().Text = "Bikes sell best"
+        Menu(MyExplorer, "TSButtonSave").PerformClick()
+        Dim MyReports As SolutionFolder = MySource.Solution.Reports
+        Dim MyFile As SolutionFile = MyReports.GetQueryFile(Path.Combine(MyReports.DisplayLocation, "Comments.Cydalio"))
+        mvarWindow.CurrentDocument.Save(MyFile)
+
+        CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MySource.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Single())
+        Wait()
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBShowComments").PerformClick()
+
+        Assert.Equal("Bikes sell best", FindAll(Of RichTextBox)(MyExplorer).Single().Text.Trim())
+        Menu(MyExplorer, "TSButtonNew").PerformClick()
+        Menu(MyExplorer, "TSButtonSave").PerformClick()
+        Assert.DoesNotContain("Bikes", mvarWindow.CurrentDocument.Comments)
+    End Sub
+
+End Class
