@@ -109,6 +109,7 @@ Partial Public Class PowerPanels
         If MyLogOut Then
             ' Lets queued window messages run before the options panel and logout take over.
             Application.DoEvents()
+            Me.OnMeLoadingPerspectives()
             Me.OnSuitePanelOptions()
             Me.PerformLogout(True)
 
@@ -297,10 +298,28 @@ ExitProcess:
     End Sub
 
     ''' <summary>
-    ''' Keeps the user's settings (recent documents, page layout) for the next start.
+    ''' Keeps the user's settings (recent documents, page layout and the options of DialogOptions) for the next start.
     ''' </summary>
     Private Sub OnMeSavingPerspectives()
+        My.Settings.VisualStyle = Me.ColorSchema
+        My.Settings.Language = Me.Languages
+        My.Settings.MainTabAlignment = Me.MainTabAlignment
+        My.Settings.ShowTabs = Me.ShowTabs
+        My.Settings.ShowToolTips = Me.ShowToolTips
+        My.Settings.SaveAsExcel = Me.SaveAsExcel
         My.Settings.Save()
+    End Sub
+
+    ''' <summary>
+    ''' Applies the options OnMeSavingPerspectives kept, once the window is shown (the tooltips need its handle).
+    ''' </summary>
+    Private Sub OnMeLoadingPerspectives()
+        Me.ColorSchema = My.Settings.VisualStyle
+        Me.Languages = My.Settings.Language
+        Me.MainTabAlignment = My.Settings.MainTabAlignment
+        Me.ShowTabs = My.Settings.ShowTabs
+        Me.ShowToolTips = My.Settings.ShowToolTips
+        Me.SaveAsExcel = My.Settings.SaveAsExcel
     End Sub
 
     ''' <summary>

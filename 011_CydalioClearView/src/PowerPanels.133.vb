@@ -42,7 +42,7 @@ Partial Public Class PowerPanels
             ' do not touch the tab pages again.
             If Not mvarToolTips = MyValue Then
                 mvarToolTips = MyValue
-                mvarC1SuperTooltip.Active = MyValue
+                Me.C1SuperTooltip.Active = MyValue
                 If DockingTabFill.TabPages.Count > 0 Then
                     For Each myObj As C1.Win.C1Command.C1DockingTabPage In DockingTabFill.TabPages
                         ' Only tab pages whose runtime type implements ISuperToolTip get the

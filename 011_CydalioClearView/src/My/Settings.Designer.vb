@@ -618,6 +618,78 @@ Namespace My
                 Me("RecentDocuments") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Office2007Blue")>  _
+        Public Property VisualStyle() As Global.Cydalio.Common.Constants.ColorSchemaEnum
+            Get
+                Return CType(Me("VisualStyle"),Global.Cydalio.Common.Constants.ColorSchemaEnum)
+            End Get
+            Set
+                Me("VisualStyle") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("English")>  _
+        Public Property Language() As Global.Cydalio.Common.Constants.LanguageEnum
+            Get
+                Return CType(Me("Language"),Global.Cydalio.Common.Constants.LanguageEnum)
+            End Get
+            Set
+                Me("Language") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Top")>  _
+        Public Property MainTabAlignment() As Global.System.Windows.Forms.TabAlignment
+            Get
+                Return CType(Me("MainTabAlignment"),Global.System.Windows.Forms.TabAlignment)
+            End Get
+            Set
+                Me("MainTabAlignment") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("True")>  _
+        Public Property ShowTabs() As Boolean
+            Get
+                Return CType(Me("ShowTabs"),Boolean)
+            End Get
+            Set
+                Me("ShowTabs") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property ShowToolTips() As Boolean
+            Get
+                Return CType(Me("ShowToolTips"),Boolean)
+            End Get
+            Set
+                Me("ShowToolTips") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>  _
+        Public Property SaveAsExcel() As Boolean
+            Get
+                Return CType(Me("SaveAsExcel"),Boolean)
+            End Get
+            Set
+                Me("SaveAsExcel") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,114 @@
+Imports System.Windows.Forms
+Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
+Imports Cydalio.Common.Constants
+Imports Xunit
+
+''' <summary>
+''' The application menu's Options, Close All Documents and Exit, clicked on the main window
+''' as ModuleMain makes it once the licence check has passed; a second window stands for the next start. Dialogs are
+''' answered through their own inputs and buttons once they show.
+''' </summary>
+Public Class ApplicationMenuTests
+
+    Private Shared Function NewWindow() As PowerPanels
+        Dim MyWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
+        MyWindow.Show()
+        Application.DoEvents()
+        Return MyWindow
+    End Function
+
+    ''' <summary>An item of the window's ribbon or application menu by name, in its groups, tool bars and menus.</summary>
+    Private Shared Function Item(Of T As RibbonItem)(ByVal MyWindow As PowerPanels, ByVal MyName As String) As T
+        Dim MyRibbon As C1Ribbon = SampleWindowTests.FindAll(Of C1Ribbon)(MyWindow).Single()
+        Dim MyItems As New List(Of RibbonItem)(MyRibbon.ApplicationMenu.LeftPaneItems.Cast(Of RibbonItem)())
+        MyItems.AddRange(MyRibbon.Tabs.Cast(Of RibbonTab)().SelectMany(Function(MyTab) MyTab.Groups.Cast(Of RibbonGroup)()).SelectMany(Function(g) g.Items.Cast(Of RibbonItem)()))
+        Dim MyIndex As Integer = 0
+        While MyIndex < MyItems.Count
+            If TypeOf MyItems(MyIndex) Is RibbonItemContainer Then MyItems.AddRange(CType(MyItems(MyIndex), RibbonItemContainer).Items.Cast(Of RibbonItem)())
+            If TypeOf MyItems(MyIndex) Is RibbonDropDownBase Then MyItems.AddRange(CType(MyItems(MyIndex), RibbonDropDownBase).Items.Cast(Of RibbonItem)())
+            MyIndex += 1
+        End While
+        Return MyItems.OfType(Of T)().First(Function(i) i.Name = MyName)
+    End Function
+
+    ''' <summary>Answers the next dialog of the type once it shows: MyAnswer fills it, then its status bar button is clicked.</summary>
+    Private Shared Sub WhenShown(Of T As Form)(ByVal MyButton As String, Optional ByVal MyAnswer As Action(Of T) = Nothing)
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     If MyAnswer IsNot Nothing Then MyAnswer(MyDialog)
+                                     SampleWindowTests.FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = MyButton).PerformClick()
+                                 End Sub
+        MyTimer.Start()
+    End Sub
+
+    Private Shared Function Input(Of T As C1.Win.C1InputPanel.InputComponent)(ByVal MyDialog As Form, ByVal MyName As String) As T
+        Return SampleWindowTests.FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(MyDialog).SelectMany(Function(p) p.Items.Cast(Of C1.Win.C1InputPanel.InputComponent)()).OfType(Of T)().Single(Function(i) i.Name = MyName)
+    End Function
+
+    ''' <summary>Options' tab layout and Save as Excel, chosen in the dialog, then Exit confirmed.</summary>
+    Private Shared Sub ChooseOptionsAndExit(ByVal MyWindow As PowerPanels, ByVal MyTabsAtBottom As Boolean)
+        WhenShown(Of DialogOptions)("ButtonOK", Sub(d)
+                                                    Input(Of C1.Win.C1InputPanel.InputRadioButton)(d, If(MyTabsAtBottom, "RBTabsAlignBottom", "RBTabsAlignTop")).Checked = True
+                                                    Input(Of C1.Win.C1InputPanel.InputCheckBox)(d, "chkSaveAsExcel").Checked = MyTabsAtBottom
+                                                End Sub)
+        Item(Of RibbonButton)(MyWindow, "RBAppOptions").PerformClick()
+        WhenShown(Of FormClose)("ButtonOK")
+        Item(Of RibbonButton)(MyWindow, "RBAppExit").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TheChosenOptionsApplyAgainAtTheNextStart()
+        Dim MyWindow As PowerPanels = NewWindow()
+        ChooseOptionsAndExit(MyWindow, True)
+        Assert.True(MyWindow.IsDisposed)
+
+        Dim MyNextWindow As PowerPanels = NewWindow()
+        Try
+            Assert.Equal(TabAlignment.Bottom, MyNextWindow.MainTabAlignment)
+            Assert.True(MyNextWindow.SaveAsExcel)
+        Finally
+            ChooseOptionsAndExit(MyNextWindow, False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesTheWindowAfterACancelledExit()
+        Dim MyWindow As PowerPanels = NewWindow()
+        WhenShown(Of FormClose)("ButtonCancel")
+        Item(Of RibbonButton)(MyWindow, "RBAppExit").PerformClick()
+        Assert.False(MyWindow.IsDisposed)
+        Assert.True(MyWindow.Enabled)
+
+        WhenShown(Of FormClose)("ButtonOK")
+        Item(Of RibbonButton)(MyWindow, "RBAppExit").PerformClick()
+        Assert.True(MyWindow.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAllDocumentsLeavesAUsableWindowWithNoDocument()
+        Dim MyWindow As PowerPanels = NewWindow()
+        Try
+            Item(Of RibbonItem)(MyWindow, "RSBNewDashboard").PerformClick()
+            Item(Of RibbonItem)(MyWindow, "RSBNewDashboard").PerformClick()
+            Assert.NotNull(MyWindow.CurrentDocument)
+
+            Item(Of RibbonButton)(MyWindow, "RBCloseAllDocuments").PerformClick()
+            Application.DoEvents()
+
+            Assert.Null(MyWindow.CurrentDocument)
+            Using MyImage As New Drawing.Bitmap(MyWindow.Width, MyWindow.Height)
+                MyWindow.DrawToBitmap(MyImage, New Drawing.Rectangle(Drawing.Point.Empty, MyWindow.Size))
+            End Using
+            Item(Of RibbonItem)(MyWindow, "RSBNewDashboard").PerformClick()
+            Assert.NotNull(MyWindow.CurrentDocument)
+        Finally
+            MyWindow.Hide()
+            MyWindow.Dispose()
+        End Try
+    End Sub
+
+End Class
