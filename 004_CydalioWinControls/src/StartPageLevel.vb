@@ -64,7 +64,7 @@ Public Class StartPageLevel
     ''' </summary>
     Public Event PropertyChanged As PropChangeHandler
 
-    Protected mvarLevelName As String
+    Protected mvarLevelName As String = String.Empty
     Protected mvarStartPage As StartPage
     Protected mvarBounds As Rectangle
     Protected mvarDrawBounds As Rectangle

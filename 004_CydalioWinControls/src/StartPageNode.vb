@@ -37,7 +37,7 @@ Partial Public Class StartPageNode
 		BoldSelected
     End Enum
 
-    Protected mvarCaption As String
+    Protected mvarCaption As String = String.Empty
     Protected mvarValue As Double
     Protected mvarPercentage As Double
 
@@ -55,7 +55,7 @@ Partial Public Class StartPageNode
     Protected mvarShadowColor2 As Color
     Protected mvarTextColor As Color
     Protected mvarGradientMode As SuperLinearGradientMode
-    Protected mvarFont As Font
+    Protected mvarFont As Font = Control.DefaultFont
     Protected mvarForeColor As Color
     Protected mvarImage As Image
 	Protected mvarImageList As ImageList

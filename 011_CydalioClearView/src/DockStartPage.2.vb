@@ -40,6 +40,7 @@ Partial Public Class DockStartPage
         ' StartPageExplorer. mvarCaller must be set first, since this line reads Me.Caller.
         Me.ColorSchema = Me.Caller.ColorSchema
         Me.StartPageExplorer.Owner = Me
+        Me.LoadStartPage()
 
     End Sub
 

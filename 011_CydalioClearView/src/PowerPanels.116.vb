@@ -261,6 +261,7 @@ Partial Public Class PowerPanels
         ' This runs after InitializeComponent because it uses the designer-created pages and image
         ' lists.
         Me.PrepareNavigationPages()
+        Me.InitialiseStartPage()
 
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
         Me.PrepareLicenceMenus()

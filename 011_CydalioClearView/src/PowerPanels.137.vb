@@ -19,6 +19,16 @@ Partial Public Class PowerPanels
 
 #Region " PowerPanel ContextMenu Events"
 
+    Private Sub InitialiseStartPage()
+
+        ' Each call creates a new start page and adds it to DockingTabFill.
+        DCStartPage = New DockStartPage(Me)
+        DCStartPage.Text = My.Resources.StartPageCaption
+        DockingTabFill.Controls.Add(DCStartPage)
+        DCStartPage.Show()
+
+    End Sub
+
     Private Sub OnRBStartPage(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 
         If DCStartPage Is Nothing Then
@@ -83,6 +93,7 @@ Partial Public Class PowerPanels
         End Select
 
         DCStartPage.Refresh()
+        DCStartPage.SaveStartPage()
 
     End Sub
 

@@ -2957,6 +2957,7 @@ Partial Class PowerPanels
         AddHandler Me.RBStartPageNodeSizeSmall.Click, AddressOf Me.OnRBStartPageNodeSize
         AddHandler Me.RBStartPageNodeSizeMedium.Click, AddressOf Me.OnRBStartPageNodeSize
         AddHandler Me.RBStartPageNodeSizeLarge.Click, AddressOf Me.OnRBStartPageNodeSize
+        AddHandler Me.RBStartPageOptions.Click, AddressOf Me.RGStartPage_DialogLauncherClick
         AddHandler Me.DockingTabFill.SelectedIndexChanged, AddressOf Me.DockingTabFill_SelectedIndexChanged
         AddHandler Me.DockingTabFill.TabPageClosing, AddressOf Me.DockingTabFill_TabPageClosing
         AddHandler Me.DockingTabRight.SelectedIndexChanged, AddressOf Me.DockingTabRight_SelectedIndexChanged

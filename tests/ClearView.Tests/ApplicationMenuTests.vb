@@ -2,10 +2,11 @@ Imports System.Windows.Forms
 Imports C1.Win.C1Ribbon
 Imports Cydalio.ClearView
 Imports Cydalio.Common.Constants
+Imports Cydalio.Win.Controls
 Imports Xunit
 
 ''' <summary>
-''' The application menu's Options, Close All Documents and Exit, clicked on the main window
+''' The application menu's Options, Close All Documents and Exit and the Home tab's start page, clicked on the main window
 ''' as ModuleMain makes it once the licence check has passed; a second window stands for the next start. Dialogs are
 ''' answered through their own inputs and buttons once they show.
 ''' </summary>
@@ -106,6 +107,30 @@ Public Class ApplicationMenuTests
             Item(Of RibbonItem)(MyWindow, "RSBNewDashboard").PerformClick()
             Assert.NotNull(MyWindow.CurrentDocument)
         Finally
+            MyWindow.Hide()
+            MyWindow.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheStartPageKeepsItsReportGroupsAndNodeSizeForTheNextStart()
+        Dim MyWindow As PowerPanels = NewWindow()
+        Dim MyKept As String = MyWindow.SolutionClient.StartPageInnerXML
+        Try
+            Dim MyLevels As Integer = SampleWindowTests.FindAll(Of StartPageExplorer)(MyWindow).Single().StartPageLevels.Count
+            Item(Of RibbonButton)(MyWindow, "RBStartPageAddReportGroup").PerformClick()
+            Item(Of RibbonButton)(MyWindow, "RBStartPageNodeSizeLarge").PerformClick()
+            Assert.Equal(MyLevels + 1, SampleWindowTests.FindAll(Of StartPageExplorer)(MyWindow).Single().StartPageLevels.Count)
+            MyWindow.Hide()
+            MyWindow.Dispose()
+
+            MyWindow = NewWindow()
+            Dim MyPage As StartPageExplorer = SampleWindowTests.FindAll(Of StartPageExplorer)(MyWindow).Single()
+            Assert.Equal(SPNodeSizeEnum.NodeSizeLarge, MyPage.SPNodeSize)
+            Assert.Equal(MyLevels + 1, MyPage.StartPageLevels.Count)
+            Assert.Equal(SPNodeTypeEnum.ReportGroup, MyPage.StartPageLevels(MyLevels).StartPageNodes(0).Type)
+        Finally
+            MyWindow.SolutionClient.AddStartPage(MyKept)
             MyWindow.Hide()
             MyWindow.Dispose()
         End Try
