@@ -114,6 +114,11 @@ Partial Public Class SolutionClient
 
         Try
 
+            ' The new instance is handed back to the caller through the ByRef parameter. It is made
+            ' first: a URL that is no URI fails here, before anything is written.
+            MyServer = Nothing
+            MyServer = New Cydalio.ReportingServices.ObjectModel.ReportServer(MyServerName, MyURL)
+
             'create the ReportServer element
             Dim myServerElement As Xml.XmlElement = mvarDocument.CreateElement("ReportServer")
             mvarReportServersNode.AppendChild(myServerElement)
@@ -127,10 +132,6 @@ Partial Public Class SolutionClient
             myServerElement.AppendChild(myElement)
             myCDataSection = mvarDocument.CreateCDataSection(MyURL)
             myElement.AppendChild(myCDataSection)
-
-            ' The new instance is handed back to the caller through the ByRef parameter.
-            MyServer = Nothing
-            MyServer = New Cydalio.ReportingServices.ObjectModel.ReportServer(MyServerName, MyURL)
 
             mvarReportServers.Add(MyServer)
 

@@ -223,9 +223,6 @@ Partial Public Class PowerPanels
         Me.RBSaveAsExcel.LargeImage = Me.ImageList32.Images(26)
         Me.RBSaveAsPowerPanels.LargeImage = Me.ImageList32.Images(27)
         Me.RBSaveAsMSReport.LargeImage = Me.ImageList32.Images(28)
-        ' The button is hidden, but its icon is still loaded and assigned. Index 28 therefore
-        ' stays taken and the entries after it keep their positions.
-        Me.RBSaveAsMSReport.Visible = False
 
         ' PivotChart takes index 29 and is not assigned here. Its load is what keeps Chart3D at
         ' 30.

@@ -79,7 +79,7 @@ Partial Public Class PowerPanels
 
 			MyReport = CType(MyValue, Cydalio.ReportingServices.ObjectModel.Report)
 			myReportSheetTypes = New Cydalio.Solutions.ReportSheetTypes
-			mySheet = New Cydalio.Solutions.ReportSheetType("Sheet 1", CurrentSolution)
+			mySheet = New Cydalio.Solutions.ReportSheetType("Sheet 1", Solution)
 			myGroup = New Cydalio.Solutions.ReportGroupType("Group 1")
 			myPanel = New Cydalio.Solutions.ReportPanelType(Cydalio.Solutions.QueryTypeEnum.ReportViewer, Nothing, "PowerPanel 1", Cydalio.Solutions.QueryUsageMode.Normal)
 			myGroup.ReportPanelTypes.Add(myPanel)

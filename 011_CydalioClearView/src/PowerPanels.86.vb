@@ -58,6 +58,8 @@ Partial Public Class PowerPanels
         End Try
 
         Try
+            ' The server stays registered: disconnected, it offers Connect again.
+            Call MyServer.Disconnect()
             Call MyServer.Dispose()
         Catch ex As Exception
         End Try

@@ -426,6 +426,8 @@ Partial Public Class RSSource
             AddServer(Me.SelectedNode, MyRSServer)
             Me.SelectedNode.Expand()
          End If
+      ElseIf MyError IsNot Nothing Then
+         MessageBox.Show(MyError.Description, MyError.Source, MessageBoxButtons.OK, MessageBoxIcon.Error)
       End If
 
    End Sub

@@ -19,12 +19,14 @@ Namespace ObjectModel
         Private mvarIsConnected As Boolean
 
         ''' <summary>
-        ''' A server as registered: its display name and the URL that Connect completes.
+        ''' A server as registered: its display name and the URL that Connect completes, which it
+        ''' keeps as typed in RegisteredUrl.
         ''' </summary>
         Public Sub New(ByVal MyServerName As String, ByVal MyUrl As String)
             mvarServerName = MyServerName
             mvarUrl = MyUrl
             Me.Url = MyUrl
+            mvarRegisteredUrl = MyUrl
         End Sub
 
 
