@@ -361,12 +361,14 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             End Try
         End Function
 
-        ''' <summary>Sum, Aggregate, Avg, Min and Max of the set's non-empty cells (Nothing when all are
-        ''' empty), each under the current members and the expression's; Count of its tuples.</summary>
+        ''' <summary>Sum, Aggregate, Avg, Min, Max and StdDev (of a sample) of the set's non-empty cells (Nothing
+        ''' when all are empty), each under the current members and the expression's (or of a numeric expression's
+        ''' values, one for each tuple); Count of its tuples.</summary>
         Private Function Summary(name As String, args As List(Of Object)) As Object
             Dim tuples = ToSet(args(0))
-            Dim expression = If(args.Count > 1 AndAlso Not TypeOf args(1) Is String, ToSet(args(1)).FirstOrDefault(), Nothing)
-            Dim values = tuples.Select(Function(t) ValueOf(New List(Of Member()) From {t.Concat(If(expression, New Member() {})).ToArray()})).
+            Dim expression = If(args.Count > 1 AndAlso Not TypeOf args(1) Is String AndAlso Not TypeOf args(1) Is List(Of Object), ToSet(args(1)).FirstOrDefault(), Nothing)
+            Dim values = If(TypeOf args(1 Mod args.Count) Is List(Of Object), DirectCast(args(1), List(Of Object)),
+                tuples.Select(Function(t) ValueOf(New List(Of Member()) From {t.Concat(If(expression, New Member() {})).ToArray()}))).
                 Where(Function(v) v IsNot Nothing).Select(Function(v) CDbl(v)).ToList()
             If name = "COUNT" Then Return CDbl(If(args.Count > 1 AndAlso Equals(args(1), "EXCLUDEEMPTY"), values.Count, tuples.Count))
             If values.Count = 0 Then Return Nothing
@@ -374,6 +376,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Case "AVG" : Return values.Average()
                 Case "MIN" : Return values.Min()
                 Case "MAX" : Return values.Max()
+                Case "STDDEV", "STDEV" : Return If(values.Count < 2, Nothing, Math.Sqrt(values.Sum(Function(v) (v - values.Average()) ^ 2) / (values.Count - 1)))
                 Case Else : Return values.Sum()
             End Select
         End Function
@@ -563,7 +566,15 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                             args.Add(Peek.Text.ToUpperInvariant()) ' a flag such as SELF_AND_AFTER or RECURSIVE
                             Pos += 1
                         Else
+                            Dim argStart = Pos
                             args.Add(ParseArgument())
+                            ' A summary's numeric expression (such as a difference of two measures, not a member
+                            ' or tuple) is evaluated for each tuple of its set, the tuple's members being the
+                            ' current ones.
+                            If args.Count = 2 AndAlso {"SUM", "AGGREGATE", "AVG", "MIN", "MAX", "STDDEV", "STDEV"}.Contains(name) AndAlso IsNumeric(argStart) Then
+                                Pos = argStart
+                                args(1) = ForEachTuple(ToSet(args(0)), Function() ValueOf(ParseCondition()))
+                            End If
                         End If
                     Loop While Accept(",")
                 End If
@@ -573,6 +584,21 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 result = ParsePath()
             End If
             Return Suffixes(result)
+        End Function
+
+        ''' <summary>Whether the argument at the position reads as a number (an arithmetic expression), not a member,
+        ''' tuple or set; the position is kept.</summary>
+        Private Function IsNumeric(start As Integer) As Boolean
+            Dim saved = Pos
+            Try
+                Pos = start
+                Dim value = ParseCondition()
+                Return (value Is Nothing OrElse TypeOf value Is Double) AndAlso (IsSym(",") OrElse IsSym(")"))
+            Catch ex As AdomdErrorResponseException
+                Return False
+            Finally
+                Pos = saved
+            End Try
         End Function
 
         ''' <summary>Generate(set, expression [, ALL]): the expression evaluated once for each tuple of
@@ -947,7 +973,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     If tuples.Count = 0 Then Return tuples
                     Dim deepest = If(args.Count > 1 AndAlso TypeOf args(1) Is Level, DirectCast(args(1), Level).Number, tuples.Max(Function(t) t(0).Level.Number))
                     Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
-                Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT"
+                Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT", "STDDEV", "STDEV"
                     Return Summary(name, args)
                 Case "LEFT", "RIGHT"
                     Dim text = Convert.ToString(args(0)), n = Math.Min(CInt(NumberOf(args(1))), Convert.ToString(args(0)).Length)
