@@ -158,8 +158,9 @@ Partial Public Class AdomdRankTrendTable
                 MyMember.CalculateTrend()
             End If
         Next
+        If MyPeriods.Count > 0 Then Me.ReadRankStatistics(MyPeriods.Count)
 
-        Dim MyStatistics() As String = {"Statistics_RelativeRank", "Statistics_MaxRank", "Statistics_MinRank", "Statistics_AverageRank"}
+        Dim MyStatistics() As String = {"Statistics_RelativeRank", "Statistics_MaxRank", "Statistics_MinRank", "Statistics_AverageRank", "Statistics_Oscillation", "Statistics_StabilityRank"}
         Me.BeginUpdate()
         Try
             Me.Clear()
@@ -189,11 +190,42 @@ Partial Public Class AdomdRankTrendTable
                 Me(1 + MyRow, MyStatisticsColumn + 1) = MyMember.MaxRank
                 Me(1 + MyRow, MyStatisticsColumn + 2) = MyMember.MinRank
                 Me(1 + MyRow, MyStatisticsColumn + 3) = MyMember.AverageRank
+                Me(1 + MyRow, MyStatisticsColumn + 4) = MyMember.Oscillation
+                Me(1 + MyRow, MyStatisticsColumn + 5) = MyMember.StabilityRank
             Next
         Finally
             Me.EndUpdate()
         End Try
         mvarIsDisplayAvailable = True
+    End Sub
+
+    ''' <summary>
+    ''' Reads each member's oscillation (the span of its ranks, [Measures].[Rank Fluctuation]) and rank stability (the
+    ''' deviation of its ranks, [Measures].[Rank Stability]) from the rank data's statistics query over the periods.
+    ''' </summary>
+    Private Sub ReadRankStatistics(ByVal MyPeriodCount As Integer)
+        Dim MyCube As Cube = DirectCast(Me.Cube, Cube)
+        Dim MyResult As New AdomdMDXResult(MyCube)
+        MyResult.MdxCommand = Me.RSData.StatisticsMdx(MyPeriodCount)
+        MyResult.ExecuteInNewThread = False
+        MyResult.ExecuteQuery()
+        Dim MyCellSet As CellSet = TryCast(MyResult.Result, CellSet)
+        MyResult.Dispose()
+        If MyCellSet Is Nothing OrElse MyCellSet.Axes.Count < 2 Then Exit Sub
+        Dim MyColumns As PositionCollection = MyCellSet.Axes(0).Positions
+        Dim MyRows As PositionCollection = MyCellSet.Axes(1).Positions
+        For MyRow As Integer = 0 To MyRows.Count - 1
+            Dim MyMember As IRSMember = Me.RSData.RSMembers.Cast(Of IRSMember)().FirstOrDefault(Function(m) m.UniqueName = MyRows(MyRow).Members(0).UniqueName)
+            If MyMember Is Nothing Then Continue For
+            For MyColumn As Integer = 0 To MyColumns.Count - 1
+                Select Case MyColumns(MyColumn).Members(0).UniqueName
+                    Case "[Measures].[Rank Fluctuation]"
+                        MyMember.Oscillation = CInt(Me.GetAdomdCellValue(MyCellSet.Cells(MyColumn + MyColumns.Count * MyRow)))
+                    Case "[Measures].[Rank Stability]"
+                        MyMember.StabilityRank = Me.GetAdomdCellValue(MyCellSet.Cells(MyColumn + MyColumns.Count * MyRow))
+                End Select
+            Next
+        Next
     End Sub
 
 #End Region

@@ -17,10 +17,10 @@ Public Class RankTrendTableTests
 
             ' Q1: Bikes 10200, Clothing 150, Accessories 40; Q2 to Q4 Accessories sell more than Clothing.
             Dim MyGrid = Enumerable.Range(0, MyTable.Rows.Count).Select(Function(R) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(C) CStr(MyTable(R, C))))).ToArray()
-            Assert.Equal({"Sales Amount|Q1 2023|Q2 2023|Q3 2023|Q4 2023|RelativeRank|MaxRank|MinRank|AverageRank",
-                          "Bikes|1|1|1|1|1|1|1|1",
-                          "Accessories|3|2|2|2|2|3|2|2.25",
-                          "Clothing|2|3|3|3|3|3|2|2.75"}, MyGrid)
+            Assert.Equal({"Sales Amount|Q1 2023|Q2 2023|Q3 2023|Q4 2023|RelativeRank|MaxRank|MinRank|AverageRank|Oscillation|StabilityRank",
+                          "Bikes|1|1|1|1|1|1|1|1|1|0",
+                          "Accessories|3|2|2|2|2|3|2|2.25|2|0.5",
+                          "Clothing|2|3|3|3|3|3|2|2.75|2|0.5"}, MyGrid)
             Assert.Equal({40.0, 385.0, 110.0, 374.0}, MyData.RSMembers("[Product].[Product].[Category].&[Accessories]").RSTimeMembers.Select(Function(T) T.ActualValue).ToArray())
         End Using
     End Sub
