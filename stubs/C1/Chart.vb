@@ -404,10 +404,46 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Margins As New Margins()
     End Class
 
+    ''' <summary>A part of a chart whose settings the chart draws: a change of one draws the chart again.</summary>
+    Public MustInherit Class ChartSetting
+        Friend mChart As C1Chart
+        Protected Sub Changed()
+            If mChart IsNot Nothing Then mChart.Invalidate()
+        End Sub
+    End Class
+
     Public Class Title
-        Public Property Text As String = ""
-        Public Property Visible As Boolean = True
-        Public Property Compass As CompassEnum = CompassEnum.North
+        Inherits ChartSetting
+        Private mText As String = ""
+        Public Property Text As String
+            Get
+                Return mText
+            End Get
+            Set(value As String)
+                mText = value
+                Changed()
+            End Set
+        End Property
+        Private mVisible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                Changed()
+            End Set
+        End Property
+        Private mCompass As CompassEnum = CompassEnum.North
+        Public Property Compass As CompassEnum
+            Get
+                Return mCompass
+            End Get
+            Set(value As CompassEnum)
+                mCompass = value
+                Changed()
+            End Set
+        End Property
         Public ReadOnly Property Style As New Style()
         Public Property Alignment As StringAlignment = StringAlignment.Center
         Friend ReadOnly Property TextFlags As TextFormatFlags
@@ -427,10 +463,27 @@ Namespace C1.Win.C1Chart
 
     Public Class Legend
         Inherits Title
+        Private mOrientation As LegendOrientationEnum
         Public Property Orientation As LegendOrientationEnum
+            Get
+                Return mOrientation
+            End Get
+            Set(value As LegendOrientationEnum)
+                mOrientation = value
+                Changed()
+            End Set
+        End Property
+        Private mReversed As Boolean
         Public Property Reversed As Boolean
+            Get
+                Return mReversed
+            End Get
+            Set(value As Boolean)
+                mReversed = value
+                Changed()
+            End Set
+        End Property
         Public Property LegendProperty As Object
-        Friend mChart As C1Chart
         ''' <summary>The chart group and series whose legend entry is at (x, y); False where there is none.</summary>
         Public Function SeriesFromCoord(x As Integer, y As Integer, ByRef groupIndex As Integer, ByRef seriesIndex As Integer) As Boolean
             For Each entry In mChart.LegendEntries
@@ -684,11 +737,38 @@ Namespace C1.Win.C1Chart
 
     ''' <summary>One plot of the chart: a chart type and its series.</summary>
     Public Class ChartGroup
-        Friend mChart As C1Chart
+        Inherits ChartSetting
+        Private mChartType As Chart2DTypeEnum
         Public Property ChartType As Chart2DTypeEnum
+            Get
+                Return mChartType
+            End Get
+            Set(value As Chart2DTypeEnum)
+                mChartType = value
+                Changed()
+            End Set
+        End Property
         Public ReadOnly Property ChartData As New ChartData()
+        Private mStacked As Boolean
         Public Property Stacked As Boolean
+            Get
+                Return mStacked
+            End Get
+            Set(value As Boolean)
+                mStacked = value
+                Changed()
+            End Set
+        End Property
+        Private mStacked100Percent As Boolean
         Public Property Stacked100Percent As Boolean
+            Get
+                Return mStacked100Percent
+            End Get
+            Set(value As Boolean)
+                mStacked100Percent = value
+                Changed()
+            End Set
+        End Property
         Public Property Is100Percent As Boolean
             Get
                 Return Stacked100Percent
@@ -700,9 +780,27 @@ Namespace C1.Win.C1Chart
         Public Property Opacity As Double = 1
         Public ReadOnly Property Radar As New RadarProperties()
         Public ReadOnly Property HiLoData As New HiLoProperties()
+        Private mUse3D As Boolean
         Public Property Use3D As Boolean
+            Get
+                Return mUse3D
+            End Get
+            Set(value As Boolean)
+                mUse3D = value
+                Changed()
+            End Set
+        End Property
         Public Property UseVisualEffects As Boolean
-        Public Property Visible As Boolean = True
+        Private mVisible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                Changed()
+            End Set
+        End Property
         Public Property ShowOutline As Boolean
         Public Property Name As String
         Public ReadOnly Property Bar As New BarProperties()
@@ -1066,6 +1164,8 @@ Namespace C1.Win.C1Chart
         Public Sub New()
             ChartGroups = New ChartGroups(Me)
             Legend.mChart = Me
+            Header.mChart = Me
+            Footer.mChart = Me
             DoubleBuffered = True
             SetStyle(ControlStyles.ResizeRedraw, True)
             BackColor = Color.White

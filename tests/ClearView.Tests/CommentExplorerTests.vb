@@ -15,8 +15,8 @@ Friend Module WindowRibbon
         While MyPending.Count > 0
             Dim MyItem As RibbonItem = MyPending.Dequeue()
             If MyItem.Name = MyName Then Return CType(MyItem, T)
-            If TypeOf MyItem Is RibbonItemContainer Then
-                For Each MyChild As RibbonItem In CType(MyItem, RibbonItemContainer).Items
+            If TypeOf MyItem Is RibbonItemContainer OrElse TypeOf MyItem Is RibbonDropDownBase Then
+                For Each MyChild As RibbonItem In CType(MyItem, Object).Items
                     MyPending.Enqueue(MyChild)
                 Next
             End If

@@ -1,0 +1,33 @@
+Imports System.Linq
+Imports C1.Win.C1Ribbon
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type or shows its legend.</summary>
+Public Class ChartRedrawTests
+    Inherits SampleWindowTests
+
+    <Fact>
+    Public Sub ThePieAndLegendButtonsDrawTheGraphAgain()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
+        Dim MyRedraws As Integer = 0
+        AddHandler MyGraph.Invalidated, Sub() MyRedraws += 1
+
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBGraph2DPie").PerformClick()
+
+        Assert.Equal(C1.Win.C1Chart.Chart2DTypeEnum.Pie, MyGraph.ChartGroups.Group0.ChartType)
+        Assert.True(MyRedraws > 0)
+        MyRedraws = 0
+
+        WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBLegendVisible").PerformClick()
+
+        Assert.True(MyGraph.Legend.Visible)
+        Assert.True(MyRedraws > 0)
+    End Sub
+
+End Class
