@@ -317,8 +317,11 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         End Function
 
         ''' <summary>The query's cell set flattened: one row a row position, one column a row hierarchy's
-        ''' captions then one a column position.</summary>
+        ''' captions then one a column position. A DAX query's rows (Dax.vb), or a DRILLTHROUGH's (DrillThrough.vb).</summary>
         Public Function ExecuteReader() As AdomdDataReader
+            If Connection Is Nothing Then Throw New InvalidOperationException("The command has no connection.")
+            If DaxQuery.IsDax(CommandText) Then Return New AdomdDataReader(New DaxQuery(Connection.Opened, CommandText).Execute())
+            If DrillThroughQuery.IsDrillThrough(CommandText) Then Return New AdomdDataReader(DrillThroughQuery.Execute(Connection.Opened, CommandText, mParameters))
             Return New AdomdDataReader(MdxQuery.Flatten(ExecuteCellSet()))
         End Function
 

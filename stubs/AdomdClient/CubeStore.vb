@@ -64,6 +64,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     cube.NamedSetList.Add(New NamedSet With {.Cube = cube, .mName = Attr(s, "Name"), .mUniqueName = Bracket(Attr(s, "Name")),
                                           .Text = Attr(s, "Expression"), .Folder = Attr(s, "DisplayFolder", "")})
                 Next
+                CubeObjects.Read(cube, c)
                 ReadFacts(cube, c)
                 database.Cubes.Add(cube)
             Next

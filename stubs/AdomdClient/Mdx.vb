@@ -975,6 +975,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Return DrillDown(tuples, Function(m) m.Level.Number = deepest)
                 Case "SUM", "AGGREGATE", "AVG", "MIN", "MAX", "COUNT", "STDDEV", "STDEV"
                     Return Summary(name, args)
+                Case "KPIVALUE", "KPIGOAL", "KPISTATUS", "KPITREND", "KPIWEIGHT"
+                    Return KpiMember(name.Substring(3), CStr(args(0)))
                 Case "LEFT", "RIGHT"
                     Dim text = Convert.ToString(args(0)), n = Math.Min(CInt(NumberOf(args(1))), Convert.ToString(args(0)).Length)
                     Return If(name = "LEFT", text.Substring(0, n), text.Substring(text.Length - n))

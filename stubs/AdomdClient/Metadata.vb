@@ -161,6 +161,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Friend ReadOnly NamedSetList As New List(Of NamedSet)
         Friend ReadOnly Facts As New List(Of FactRow)
         Friend Updated As Date
+        Friend ReadOnly KpiList As New List(Of Kpi)
+        Friend ReadOnly ActionList As New List(Of CubeAction)
 
         Public ReadOnly Property Type As CubeType
             Get
@@ -182,7 +184,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
 
         Public ReadOnly Property Kpis As KpiCollection
             Get
-                Return New KpiCollection(New Kpi() {})
+                Return New KpiCollection(KpiList)
             End Get
         End Property
 
@@ -706,39 +708,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                                   "DEFAULT_FORMAT_STRING", Format, "MEASUREGROUP_NAME", Cube.Name,
                                   "MEASURE_GROUP_NAME", Cube.Name, "MEASURE_DISPLAY_FOLDER", Folder,
                                   "DESCRIPTION", Description, "EXPRESSION", "")
-        End Function
-    End Class
-
-    ''' <summary>The sample cube holds no KPI; the type is here for the collection its callers read.</summary>
-    Public NotInheritable Class Kpi
-        Inherits MetadataObject
-
-        Public ReadOnly Property DisplayFolder As String
-            Get
-                Return ""
-            End Get
-        End Property
-
-        Public ReadOnly Property ParentKpi As Kpi
-            Get
-                Return Nothing
-            End Get
-        End Property
-
-        Public ReadOnly Property StatusGraphic As String
-            Get
-                Return ""
-            End Get
-        End Property
-
-        Public ReadOnly Property TrendGraphic As String
-            Get
-                Return ""
-            End Get
-        End Property
-
-        Friend Overrides Function SchemaRow() As PropertyCollection
-            Return [Property].Row("KPI_NAME", Name, "KPI_CAPTION", Caption)
         End Function
     End Class
 

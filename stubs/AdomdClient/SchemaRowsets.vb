@@ -99,7 +99,9 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                             Yield m.SchemaRow()
                         Next
                     Case "MDSCHEMA_ACTIONS"
-                        ' The sample cubes define no actions.
+                        For Each row In CubeObjects.ActionRows(cube, Restriction(restrictions, "COORDINATE"))
+                            Yield row
+                        Next
                     Case Else
                         Throw New AdomdErrorResponseException("The Analysis Services stand-in serves no schema rowset " & rowset & ".")
                 End Select
