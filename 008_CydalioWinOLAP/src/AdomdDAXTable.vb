@@ -195,6 +195,7 @@ Public Class AdomdDAXTable
         ' Every exception is caught above, so this always runs and balances the BeginUpdate
         ' before the Try.
         Me.EndUpdate()
+        If myAppError IsNot Nothing Then Me.OnPropertyChanged(Me, DAXTableEvents.ExecutionError, myAppError)
     End Sub
 
     Public NotOverridable Overrides Sub ExecuteQuery(ByVal MyMdxCommand As String)

@@ -1,4 +1,3 @@
-' Left out (README): handlers of another DAX editor design (QueryEditor, DaxEditor go-to-line and find) that nothing wires.
 Partial Public Class PowerDAXEditor
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements IStatusBar
@@ -10,13 +9,13 @@ Partial Public Class PowerDAXEditor
 
 #Region " Events"
 
-    Private Sub MenuExecute_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuExecute_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuExecute.Click
 
         ' Empty or whitespace-only text is not sent, and without an active data table the click
         ' does nothing.
-        If Not String.IsNullOrEmpty(Trim(Me.QueryEditor.Text)) Then
+        If Not String.IsNullOrEmpty(Trim(Me.MdxEditor.Text)) Then
             If Me.DAXTable IsNot Nothing Then
-                Me.DAXTable.ExecuteQuery(Me.QueryEditor.Text)
+                Me.DAXTable.ExecuteQuery(Me.MdxEditor.Text)
             End If
         End If
     End Sub

@@ -9,12 +9,15 @@ Partial Public Class PowerDAXEditor
     Friend WithEvents CPHeader2 As Cydalio.Win.Controls.CPHeader
 
 
-    ' The results table: 008's AdomdDAXTable on the editor's data source and DAX, with the editor's colour schema and styles.
+    ' The results table: 008's AdomdDAXTable on the editor's data source and DAX, with the editor's colour schema and styles,
+    ' shown in the Data tab's table panel (its events reach OnDAXTableEvents from that named smart panel).
     Overloads ReadOnly Property DAXTable() As DAXTable Implements Cydalio.Win.OLAP.IDAXTableEvents.DAXTable
         Get
             If mvarDAXTable Is Nothing AndAlso Me.DataSource IsNot Nothing Then
                 mvarDAXTable = AdomdDAXTable.CreateInstance(Me.DataSource, Me.MdxEditor.Text)
                 If mvarDAXTable IsNot Nothing Then
+                    mvarDAXTable.Dock = DockStyle.Fill
+                    Me.SPTable.Controls.Add(mvarDAXTable)
                     mvarDAXTable.ColorSchema = Me.ColorSchema
                     If mvarPivotStyles IsNot Nothing AndAlso mvarPivotStyles.Count > 0 Then
                         mvarDAXTable.PivotStyles.Clear()

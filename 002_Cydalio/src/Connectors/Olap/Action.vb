@@ -12,8 +12,8 @@ Public Class Action
 #Region "Declarations"
     Private mvarActionMembers As ActionMembers
     Private mvarIsDrillthrough As Boolean
-    Private mvarCellMembers As CVStrings
-    Private mvarCellMeasures As CVStrings
+    Private mvarCellMembers As New CVStrings
+    Private mvarCellMeasures As New CVStrings
     Private mvarApplicationName As String
     Private mvarType As ActionTypeEnum
     Private mvarCoordinateName As String

@@ -1,0 +1,100 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The DAX editor a data source's New > DAX Editor... menu opens (SolutionSource): DAX typed there runs on Execute in
+''' its Data tab, and Accept shows it in the window's DAX table, evaluated by the ADOMD stand-in over the sample cube's
+''' facts; a DAX syntax error is told in a message and loads no row.
+''' </summary>
+Public Class DAXEditorTests
+    Inherits SampleWindowTests
+
+    ''' <summary>A property or field of an object (or of its base classes) by name, whatever its access.</summary>
+    Friend Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+        Dim MyFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+        Dim MyType As Type = MyObject.GetType()
+        Do While MyType IsNot Nothing
+            Dim MyProperty As PropertyInfo = MyType.GetProperties(MyFlags).FirstOrDefault(Function(p) p.Name = MyName AndAlso p.GetIndexParameters().Length = 0)
+            If MyProperty IsNot Nothing Then Return MyProperty.GetValue(MyObject, Nothing)
+            Dim MyField As FieldInfo = MyType.GetField(MyName, MyFlags)
+            If MyField IsNot Nothing Then Return MyField.GetValue(MyObject)
+            MyType = MyType.BaseType
+        Loop
+        Throw New MissingMemberException(MyObject.GetType().Name, MyName)
+    End Function
+
+    Private Shared Function Rows(ByVal MyTable As C1.Win.C1FlexGrid.C1FlexGrid) As String()
+        Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(1, MyTable.Cols.Count - 1).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
+    End Function
+
+    ''' <summary>Runs MyAction on the first open form MyFound accepts, once it shows, while MyOpen (which shows it modally) runs.</summary>
+    Friend Shared Sub WhileShown(ByVal MyFound As Func(Of Form, Boolean), ByVal MyAction As Action(Of Form), ByVal MyOpen As Action)
+        Using MyTimer As New Timer With {.Interval = 100}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso MyFound(f))
+                                         If MyForm Is Nothing Then Exit Sub
+                                         MyTimer.Stop()
+                                         MyAction(MyForm)
+                                     End Sub
+            MyTimer.Start()
+            MyOpen()
+        End Using
+    End Sub
+
+    ''' <summary>Opens the DAX editor from the data source's menu in the Solutions explorer and acts in it.</summary>
+    Private Sub InDAXEditor(ByVal MyAction As Action(Of PowerDAXEditor))
+        Dim MySource As DataSource = SampleSource()
+        mvarWindow.Show()
+        Dim MyExplorer As SolutionSource = FindAll(Of SolutionSource)(mvarWindow).Single()
+        GetType(SolutionSource).GetMethod("PrepareContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyExplorer, {MySource})
+        Dim MyNew As ToolStripMenuItem = CType(Member(MyExplorer, "PopupMenu"), ContextMenuStrip).Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "New")
+        Dim MyItem As ToolStripItem = MyNew.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "DAX Editor...")
+        WhileShown(Function(f) TypeOf f Is PowerDAXEditor, Sub(f) MyAction(CType(f, PowerDAXEditor)), AddressOf MyItem.PerformClick)
+        Wait()
+    End Sub
+
+    Private Shared Sub Execute(ByVal MyEditor As PowerDAXEditor, ByVal MyDAX As String)
+        CType(Member(MyEditor, "MdxEditor"), Control).Text = MyDAX
+        MyEditor.InitialiseRibbon()
+        CType(Member(MyEditor, "MenuExecute"), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub DAXTypedInTheEditorRunsThereAndInTheWindow()
+        Dim MyFiltered As String() = Nothing
+        InDAXEditor(Sub(MyEditor)
+                        Execute(MyEditor, "EVALUATE FILTER('Product', 'Product'[Category] = ""Bikes"")")
+                        MyFiltered = Rows(CType(Member(MyEditor, "DAXTable"), C1.Win.C1FlexGrid.C1FlexGrid))
+                        Execute(MyEditor, "EVALUATE SUMMARIZECOLUMNS('Product'[Category], ""Amount"", SUM('Sales'[Sales Amount])) ORDER BY [Amount] DESC")
+                        CType(Member(MyEditor, "ButtonOK"), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+                    End Sub)
+
+        Assert.Equal({"'Product'[Category]|'Product'[Product]|'Product'[Color]", "Bikes|Mountain-100|Silver", "Bikes|Road-200|Red"}, MyFiltered)
+        ' The cube file's sums of Sales Amount by category, largest first.
+        Assert.Equal({"'Product'[Category]|[Amount]", "Bikes|92100", "Accessories|1821", "Clothing|1250"}, Rows(mvarWindow.DAXTable))
+    End Sub
+
+    <Fact>
+    Public Sub ADAXSyntaxErrorIsToldAndLoadsNoRow()
+        Dim MyMessage As String = Nothing
+        Dim MyRows As Integer = -1
+        InDAXEditor(Sub(MyEditor)
+                        WhileShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                                   Sub(f)
+                                       MyMessage = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                                       f.Close()
+                                   End Sub,
+                                   Sub() Execute(MyEditor, "EVALUATE SUMMARIZECOLUMNS('Product'[Category] ""Amount"", SUM('Sales'[Sales Amount]))"))
+                        MyRows = CType(Member(MyEditor, "DAXTable"), C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count
+                        CType(Member(MyEditor, "ButtonCancel"), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+                    End Sub)
+
+        Assert.Contains("')' expected where 'Amount' stands", MyMessage)
+        Assert.Equal(0, MyRows)
+    End Sub
+
+End Class
