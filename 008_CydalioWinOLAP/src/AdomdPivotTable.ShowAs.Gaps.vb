@@ -13,7 +13,8 @@ Partial Public Class AdomdPivotTable
     ''' each data row's (column's) values; PercentInSeries, PercentInSet, Rank
     ''' and Difference give one line for each data column (row), each of its cells' share of the
     ''' series or of the whole set, rank in the series or difference from the series' previous
-    ''' cell. Each line keeps its CalculatedRowCol as its user data and in CalculatedRowCols.
+    ''' cell, among the cells of its own measure only (a measure's total for the set). Each line
+    ''' keeps its CalculatedRowCol as its user data and in CalculatedRowCols.
     ''' </summary>
     Protected Overrides Sub OnShowAs(ByVal MyMode As PivotShowMode)
         Dim MyFamily As String = Nothing, MySide As String = Nothing
@@ -23,9 +24,12 @@ Partial Public Class AdomdPivotTable
         Dim MySeries As List(Of Integer) = GetDataLines(Not IsColumn)
         If MyLines.Count = 0 OrElse MySeries.Count = 0 Then Exit Sub
         Dim IsPerCell As Boolean = (MyFamily = "PercentInSeries" OrElse MyFamily = "PercentInSet" OrElse MyFamily = "Rank" OrElse MyFamily = "Difference")
-        Dim MySetTotal As Double = 0
+        Dim MySetCells As New List(Of KeyValuePair(Of PivotMeasure, Double?))
         For Each MyLine As Integer In MyLines
-            MySetTotal += GetShowAsValues(MyLine, MySeries, IsColumn).Where(Function(V) V.HasValue).Sum(Function(V) V.Value)
+            Dim MyLineValues As List(Of Double?) = GetShowAsValues(MyLine, MySeries, IsColumn)
+            For MyPosition As Integer = 0 To MySeries.Count - 1
+                MySetCells.Add(New KeyValuePair(Of PivotMeasure, Double?)(If(IsColumn, GetPivotMeasure(MyLine, MySeries(MyPosition)), GetPivotMeasure(MySeries(MyPosition), MyLine)), MyLineValues(MyPosition)))
+            Next
         Next
         ' Per cell: one line for each series across; else one line of the series' function. All
         ' are computed before the first line moves the data.
@@ -37,7 +41,12 @@ Partial Public Class AdomdPivotTable
                 MyResults.Add(MyLines.Select(Function(L) GetSeriesFunction(MyFamily, Me.GetShowAsValues(L, MySeries, IsColumn))).ToList())
             Else
                 Dim MyValues As List(Of Double?) = Me.GetShowAsValues(MySource, MyLines, Not IsColumn)
-                MyResults.Add(Enumerable.Range(0, MyLines.Count).Select(Function(P) GetCellFunction(MyFamily, MyValues, P, MySetTotal)).ToList())
+                Dim MyMeasures As List(Of PivotMeasure) = MyLines.Select(Function(L) If(IsColumn, GetPivotMeasure(L, MySource), GetPivotMeasure(MySource, L))).ToList()
+                MyResults.Add(Enumerable.Range(0, MyLines.Count).Select(Function(P)
+                                                                             Dim MySame As List(Of Integer) = Enumerable.Range(0, MyLines.Count).Where(Function(Q) MyMeasures(Q) Is MyMeasures(P)).ToList()
+                                                                             Dim MySetTotal As Double = MySetCells.Where(Function(C) C.Key Is MyMeasures(P) AndAlso C.Value.HasValue).Sum(Function(C) C.Value.Value)
+                                                                             Return GetCellFunction(MyFamily, MySame.Select(Function(Q) MyValues(Q)).ToList(), MySame.IndexOf(P), MySetTotal)
+                                                                         End Function).ToList())
             End If
         Next
         ' SparkLines: each data row's (column's) values go in its cell of the line, which paints them (OnOwnerDrawCell).
