@@ -20,9 +20,9 @@ Public Class DBServerMSSqlServer
             AddHandler MyConnection.StateChange, AddressOf Me.OnConnectionStateChange
             MyConnection.Open()
             If MyConnection.State = ConnectionState.Open Then
-               ' Stores the string as read back from the open connection, which can differ from
-               ' the input.
-               Me.SetProperty("ConnectionString", GetType(String), MyConnection.ConnectionString)
+               ' Stores the string as given: read back from the open connection it lacks a SQL
+               ' login's password, and every later connection would fail.
+               Me.SetProperty("ConnectionString", GetType(String), MyConnectionString)
                Me.Name = MyConnection.DataSource
                Return True
             End If

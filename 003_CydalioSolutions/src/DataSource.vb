@@ -78,7 +78,14 @@ Partial Public Class DataSource
     mvarDatabaseName = MyDatabaseName
     mvarCubeName = MyCubeName
     mvarType = MyType
-    mvarConnectionString = "Data Source=" & MyServerName & ";Initial Catalog=" & MyDatabaseName
+    Dim MyBuilder As New System.Data.Common.DbConnectionStringBuilder()
+    MyBuilder("Data Source") = MyServerName
+    MyBuilder("Initial Catalog") = MyDatabaseName
+    If Not String.IsNullOrEmpty(MyUserName) Then
+      MyBuilder("User ID") = MyUserName
+      MyBuilder("Password") = MyPassword
+    End If
+    mvarConnectionString = MyBuilder.ConnectionString
   End Sub
 #End Region
 

@@ -314,7 +314,7 @@ Public Class DataSourceClient
     Public Function RegisterDatasource(ByRef MyDataSource As DataSource, ByRef MyError As Common.ErrorInfo.ApplicationError) As Boolean
         Dim x As DataSource
         Dim xn As Xml.XmlElement
-        If mvarDataSources Is Nothing Then Return False
+        If Me.DataSources Is Nothing Then Return False
         If mvarDataSourcesNode Is Nothing Then Return False
         If mvarDataSources.Count > 0 Then
             For Each x In mvarDataSources

@@ -119,9 +119,10 @@ Partial Public Class FormSQLConnection
 
 		Me.ButtonOK.Enabled = False
 
-		' Each call clears the domain and takes the server name from the current text.
+		' Each call clears the domain and takes the server and database names from the current text.
 		mvarDomainName = ""
 		mvarServerName = Me.CboServers.Text
+		mvarDatabaseName = Me.CboDatabases.Text
 
 		blnResult = Me.CboServers.Text.Length > 0
 		Me.ButtonSelectDatabase.Enabled = blnResult

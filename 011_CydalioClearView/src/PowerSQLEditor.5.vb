@@ -160,7 +160,7 @@ Partial Public Class PowerSQLEditor
         Me.InitialiseRibbon()
     End Sub
 
-    Private Sub Execute()
+    Private Sub Execute() Handles MenuExecute.Click
         Dim mySqlCommand As String, myDatabase As DBDatabase
 
         If Me.RSBSelectedDB.Tag Is Nothing Then Return
@@ -169,9 +169,9 @@ Partial Public Class PowerSQLEditor
         If String.IsNullOrEmpty(mySqlCommand) Then Return
         myDatabase = CType(Me.RSBSelectedDB.Tag, DBDatabase)
         Try
-            ' This runs on the calling thread. Any exception from Exec ends in the catch below
-            ' with no message to the user.
-            myDatabase.ExecuteAsReader(mySqlCommand)
+            ' This runs on the calling thread through the editor's results table, which shows the
+            ' rows. Any exception from Exec ends in the catch below with no message to the user.
+            Me.SQLTable.ExecuteQuery(myDatabase, mySqlCommand)
         Catch ex As Exception
 
         End Try

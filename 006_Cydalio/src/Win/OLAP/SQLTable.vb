@@ -769,7 +769,7 @@ Namespace Win.OLAP
             BeginUpdate()
             Try
                 If MyData.GetType Is GetType(Cydalio.Common.ErrorInfo.ApplicationError) Then
-                    OnPropertyChanged(Me, SQLTableEvents.OnQueryError, Nothing)
+                    OnPropertyChanged(Me, SQLTableEvents.OnQueryError, MyData)
                 ElseIf MyData.GetType Is GetType(System.Data.SqlClient.SqlDataReader) Then
                     Dim DataReader As System.Data.SqlClient.SqlDataReader
                     Dim MyDataTable As DataTable
