@@ -493,6 +493,17 @@ Partial Public Class AdomdPivotTable
                 If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
                 CType(MyObject, Cydalio.Olap.Data.PivotMeasure).PivotDataBar.Type = If(MyOperation = PivotTableOperations.DataBars_Set, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Set, If(MyOperation = PivotTableOperations.DataBars_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None))
                 Me.Invalidate()
+            Case PivotTableOperations.Format, PivotTableOperations.FormatRemove
+                ' The measure's cells show their values in its format string, or as the cube formats them without one.
+                If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
+                Dim MyFormat As String = CType(MyObject, Cydalio.Olap.Data.PivotMeasure).FormatString
+                For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
+                    For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+                        Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = TryCast(Me.GetUserData(MyRow, MyColumn), Microsoft.AnalysisServices.AdomdClient.Cell)
+                        If MyCell Is Nothing OrElse Me.GetPivotMeasure(MyRow, MyColumn) IsNot MyObject Then Continue For
+                        Me(MyRow, MyColumn) = If(Not String.IsNullOrEmpty(MyFormat) AndAlso IsNumeric(MyCell.Value), Format(CDbl(MyCell.Value), MyFormat), If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue))
+                    Next
+                Next
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.Exception_Create

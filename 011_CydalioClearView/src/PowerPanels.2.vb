@@ -94,6 +94,160 @@ Partial Public Class PowerPanels
         AddHandler Me.RBExceptionBottom25Percent.Click, AddressOf Me.OnCreateExceptionDirect
         AddHandler Me.RBExceptionAverageAbove.Click, AddressOf Me.OnCreateExceptionDirect
         AddHandler Me.RBExceptionAverageBelow.Click, AddressOf Me.OnCreateExceptionDirect
+
+        'Format
+        Me.RBFormat1 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat2 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat3 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat4 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat5 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat6 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat7 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat8 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormat9 = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormatMore = New C1.Win.C1Ribbon.RibbonButton
+        Me.RBFormatRemove = New C1.Win.C1Ribbon.RibbonButton
+
+        Me.RMFormat.Items.Add(Me.RBFormat1)
+        Me.RMFormat.Items.Add(Me.RBFormat2)
+        Me.RMFormat.Items.Add(Me.RBFormat3)
+        Me.RMFormat.Items.Add(Me.RBFormat4)
+        Me.RMFormat.Items.Add(Me.RBFormat5)
+        Me.RMFormat.Items.Add(Me.RBFormat6)
+        Me.RMFormat.Items.Add(Me.RBFormat7)
+        Me.RMFormat.Items.Add(Me.RBFormat8)
+        Me.RMFormat.Items.Add(Me.RBFormat9)
+        ' The separators are added without fields, so later code can only reach them through the
+        ' Items collection.
+        Me.RMFormat.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RMFormat.Items.Add(Me.RBFormatMore)
+        Me.RMFormat.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RMFormat.Items.Add(Me.RBFormatRemove)
+
+        Me.RMFormat.Name = "RMFormat"
+        Me.RMFormat.Text = "Format"
+        Me.RBFormat1.Name = "RBFormat1"
+        Me.RBFormat1.Text = "#"
+        Me.RBFormat2.Name = "RBFormat2"
+        Me.RBFormat2.Text = "#,#"
+        Me.RBFormat3.Name = "RBFormat3"
+        Me.RBFormat3.Text = "#,#.0"
+        Me.RBFormat4.Name = "RBFormat4"
+        Me.RBFormat4.Text = "#,#.00"
+        Me.RBFormat5.Name = "RBFormat5"
+        Me.RBFormat5.Text = "Standard"
+        Me.RBFormat6.Name = "RBFormat6"
+        Me.RBFormat6.Text = "Currency"
+        Me.RBFormat7.Name = "RBFormat7"
+        Me.RBFormat7.Text = "Short Date"
+        Me.RBFormat8.Name = "RBFormat8"
+        Me.RBFormat8.Text = "Short Time"
+        Me.RBFormat9.Name = "RBFormat9"
+        Me.RBFormat9.Text = "Percent"
+        Me.RBFormatMore.Name = "RBFormatMore"
+        Me.RBFormatMore.Text = "" & "..."
+        ' Remove starts disabled, and nothing in this method enables it.
+        Me.RBFormatRemove.Enabled = False
+        Me.RBFormatRemove.Name = "RBFormatRemove"
+        Me.RBFormatRemove.Text = ""
+
+        AddHandler Me.RBFormat1.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat2.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat3.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat4.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat5.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat6.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat7.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat8.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormat9.Click, AddressOf Me.OnSelectedFormat
+        ' More shares OnSelectedFormat with the nine fixed formats, so that handler also receives
+        ' clicks that name no fixed format.
+        AddHandler Me.RBFormatMore.Click, AddressOf Me.OnSelectedFormat
+        AddHandler Me.RBFormatRemove.Click, AddressOf Me.OnRemoveFormat
+
+        'DataBars
+        Me.RBDataBarsNone = New C1.Win.C1Ribbon.RibbonToggleButton
+        Me.RBDataBarsSeries = New C1.Win.C1Ribbon.RibbonToggleButton
+        Me.RBDataBarsSet = New C1.Win.C1Ribbon.RibbonToggleButton
+        Me.RLDatabarsType = New C1.Win.C1Ribbon.RibbonLabel
+        Me.RLDatabarsType.Name = "RLDatabarsType"
+        Me.RLDatabarsType.Text = "Data bars type"
+        Me.RBDataBarsNone.Name = "RBDataBarsNone"
+        Me.RBDataBarsNone.Text = "None"
+        ' None starts pressed and the other two released. No grouping is set on these toggles
+        ' here, so keeping a single one pressed depends on their click handler.
+        Me.RBDataBarsNone.Pressed = True
+        Me.RBDataBarsSeries.Name = "RBDataBarsSeries"
+        Me.RBDataBarsSeries.Text = ""
+        Me.RBDataBarsSeries.Pressed = False
+        Me.RBDataBarsSet.Name = "RBDataBarsSet"
+        Me.RBDataBarsSet.Text = "Sets"
+        Me.RBDataBarsSet.Pressed = False
+        Me.RLDatabarsColor = New C1.Win.C1Ribbon.RibbonLabel
+        Me.RLDatabarsColor.Name = "RLDatabarsColor"
+        Me.RLDatabarsColor.Text = "Fill color"
+        Me.RCBDataBarsLineColor = New C1.Win.C1Ribbon.RibbonColorPicker
+        Me.RCBDataBarsLineColor.Name = "RCBDataBarsLineColor"
+        Me.RCBDataBarsLineColor.Text = "Line Color"
+        Me.RCBDataBarsFillColor = New C1.Win.C1Ribbon.RibbonColorPicker
+        Me.RCBDataBarsFillColor.Name = "RCBDataBarsFillColor"
+        Me.RCBDataBarsFillColor.Text = "Fill color"
+
+        ' Type label, None, a separator, then Series and Sets, followed by the colour label and
+        ' its two pickers.
+        Me.RSBDatabars.Items.Add(Me.RLDatabarsType)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsNone)
+        Me.RSBDatabars.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsSeries)
+        Me.RSBDatabars.Items.Add(Me.RBDataBarsSet)
+        ' This single label heads both colour pickers.
+        Me.RSBDatabars.Items.Add(Me.RLDatabarsColor)
+        Me.RSBDatabars.Items.Add(Me.RCBDataBarsLineColor)
+        Me.RSBDatabars.Items.Add(Me.RCBDataBarsFillColor)
+
+        AddHandler Me.RBDataBarsNone.Click, AddressOf Me.OnSelectedDataBars
+        AddHandler Me.RBDataBarsSeries.Click, AddressOf Me.OnSelectedDataBars
+        AddHandler Me.RBDataBarsSet.Click, AddressOf Me.OnSelectedDataBars
+        ' Both pickers raise the same handler, so a change to either colour goes through one path.
+        AddHandler Me.RCBDataBarsLineColor.SelectedColorChanged, AddressOf Me.OnRBDataBarColorChanged
+        AddHandler Me.RCBDataBarsFillColor.SelectedColorChanged, AddressOf Me.OnRBDataBarColorChanged
+
+        'BBIconSets
+        Me.RBIconSetsNone = New C1.Win.C1Ribbon.RibbonToggleButton
+        Me.RBIconSetsSeries = New C1.Win.C1Ribbon.RibbonToggleButton
+        Me.RBIconSetsSet = New C1.Win.C1Ribbon.RibbonToggleButton
+        ' View is a plain button rather than a toggle, so it keeps no pressed state. It still
+        ' shares OnSelectedIconSets with the three toggles.
+        Me.RBIconSetsView = New C1.Win.C1Ribbon.RibbonButton
+
+        Me.RBIconSetsNone.Name = "RBIconSetsNone"
+        Me.RBIconSetsNone.Text = "None"
+        ' As with the data bars, None starts pressed and the other toggles released.
+        Me.RBIconSetsNone.Pressed = True
+
+        Me.RBIconSetsSeries.Name = "RBIconSetsSeries"
+        Me.RBIconSetsSeries.Text = ""
+        Me.RBIconSetsSeries.Pressed = False
+
+        Me.RBIconSetsSet.Name = "RBIconSetsSet"
+        Me.RBIconSetsSet.Text = "Set"
+        Me.RBIconSetsSet.Pressed = False
+
+        Me.RBIconSetsView.Name = "RBIconSetsView"
+        Me.RBIconSetsView.Text = ""
+
+        Me.RBIconSets.Items.Add(Me.RBIconSetsNone)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsSeries)
+        Me.RBIconSets.Items.Add(Me.RBIconSetsSet)
+        Me.RBIconSets.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+        ' The second separator keeps View apart from the three choices above it.
+        Me.RBIconSets.Items.Add(Me.RBIconSetsView)
+
+        AddHandler Me.RBIconSetsNone.Click, AddressOf Me.OnSelectedIconSets
+        AddHandler Me.RBIconSetsSeries.Click, AddressOf Me.OnSelectedIconSets
+        AddHandler Me.RBIconSetsSet.Click, AddressOf Me.OnSelectedIconSets
+        AddHandler Me.RBIconSetsView.Click, AddressOf Me.OnSelectedIconSets
     End Sub
 #End Region
 

@@ -55,5 +55,6 @@ Partial Public Class PowerPanels
     ''' </summary>
     Private Sub OnShowConditionalExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
         Me.ShowExplorer(Me.ConditionalExplorer)
+        Me.ShowConditionalExceptions()
     End Sub
 End Class
