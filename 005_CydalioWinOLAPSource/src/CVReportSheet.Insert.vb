@@ -76,7 +76,13 @@ Partial Public MustInherit Class CVReportSheet
                 Select Case True
                     Case TypeOf MyContent Is PivotTable
                         Dim MyTable As PivotTable = CType(MyContent, PivotTable)
-                        If MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.ParserBuilder IsNot Nothing Then Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.ParserBuilder))
+                        If MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.ParserBuilder IsNot Nothing Then
+                            Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.ParserBuilder))
+                        ElseIf MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.PivotData IsNot Nothing Then
+                            Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.PivotData.Clone()))
+                        End If
+                    Case TypeOf MyContent Is RankTrendTable
+                        Me.AddGraphData(CType(MyContent, RankTrendTable).RSData)
                     Case TypeOf MyContent Is SQLTable
                         Me.ShowOnCurrentPanel(SQLTable.CreateInstance(CType(MyContent, SQLTable)))
                     Case TypeOf MyContent Is DAXTable

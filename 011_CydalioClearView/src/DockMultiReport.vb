@@ -224,13 +224,13 @@ Partial Public Class DockMultiReport
             Dim mySheet As CVReportSheet = Me.CurrentSheet
 
             If Not mySheet Is Nothing Then
-                Dim NewReportSheet As ReportSheetType = mySheet.ReportSheetType
+                Dim NewReportSheet As ReportSheetType = mySheet.GetReportSheet()
 
                 If Not NewReportSheet Is Nothing Then
-                    ' The new sheet takes the current sheet's ReportSheetType and Name. No Text is
-                    ' set here, unlike AddSheet.
+                    ' The new sheet takes the current sheet as it is now, its Name and Text.
                     Dim NewSheet As New SheetSource(Me, NewReportSheet)
                     NewSheet.Name = NewReportSheet.Text
+                    NewSheet.Text = NewReportSheet.Text
                     TabMain.Controls.Add(NewSheet)
 
                     NewSheet.InitialiseControls()

@@ -1,10 +1,9 @@
 
 Partial Public Class PowerPanels
 
-' The paste handlers of another design (lead's decision, issue 12): they hand the copied panel or members to
-' CVReportSheet.PastePanel / OnPasteMembers, whose work rests on the sheet's drop pieces 005 left out
-' (ReportPanel.Query/PanelObject exist nowhere); OnMenuPaste only reaches OnRBPastePanel. Their
-' AddHandler lines are not in the InitializeComponent (README: left out).
+' The paste handlers of another design (lead's decision, issue 12): they hand the copied members to
+' CVReportSheet.OnPasteMembers, whose work rests on the sheet's drop pieces 005 left out (SmartPanel.Measures
+' exists nowhere); OnMenuPaste only reaches OnRBPastePanel, which stands in PowerPanels.136.vb (issue 27).
 
     Friend Sub OnRBPastePanelMembers(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim bCheck As Boolean
@@ -79,51 +78,6 @@ Partial Public Class PowerPanels
         mySheet.OnPasteMembers(CType(cl.Tag, Cydalio.OlapParser.ParserBuilder).Clone(False))
     End Sub
 
-
-    Friend Sub OnRBPastePanel(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim p As SmartPanel
-        Dim objCopyPanelData As PPCopyPanel
-        Dim objReportSheet As CVReportSheet
-        Dim objActiveTab As C1DockingTabPage
-        Dim objType As Type
-        Dim Oldpage As IBaseDocument
-
-        If Me.RBCopyPanel.Tag Is Nothing Then Return
-        ' The check is on the exact runtime type, so an object of a class derived from PPCopyPanel
-        ' is treated as nothing to paste.
-        If Me.RBCopyPanel.Tag.GetType() IsNot GetType(PPCopyPanel) Then Return
-
-        objCopyPanelData = Nothing
-        objCopyPanelData = CType(Me.RBCopyPanel.Tag, PPCopyPanel)
-        If objCopyPanelData Is Nothing Then Return
-        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
-
-        p = Nothing
-        If Me.DockingTabFill.TabPages.Count > 0 Then
-            For Each objActiveTab In Me.DockingTabFill.TabPages
-                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
-                If objType IsNot Nothing AndAlso objType.IsInterface Then
-                    Oldpage = CType(objActiveTab, IBaseDocument)
-                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
-                        ' The first open tab whose panel with this ID casts to a SmartPanel wins.
-                        ' If the result is Nothing, the search goes on to the next tab.
-                        p = CType(Oldpage.GetPanelByID(objCopyPanelData.PanelID), SmartPanel)
-                        If p IsNot Nothing Then Exit For
-                    End If
-                End If
-            Next
-        End If
-
-        If p Is Nothing Then Return
-        ' A found panel with no child controls is not pasted.
-        If p.Controls.Count <= 0 Then Return
-
-        objReportSheet = Me.CurrentSheet
-        If objReportSheet Is Nothing Then Return
-
-        objReportSheet.PastePanel(p)
-
-    End Sub
 
 	Private Sub OnMenuPaste(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 		' As with copy, the paste handler always receives Nothing and EventArgs.Empty.

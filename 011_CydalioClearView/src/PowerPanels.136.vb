@@ -122,6 +122,51 @@ Partial Public Class PowerPanels
     End Function
 
 
+    Friend Sub OnRBPastePanel(ByVal MySender As Object, ByVal e As System.EventArgs) Handles RBPastePanel.Click, MenuPastePanel.Click
+        Dim p As SmartPanel
+        Dim objCopyPanelData As PPCopyPanel
+        Dim objReportSheet As CVReportSheet
+        Dim objActiveTab As C1DockingTabPage
+        Dim objType As Type
+        Dim Oldpage As IBaseDocument
+
+        If Me.RBCopyPanel.Tag Is Nothing Then Return
+        ' The check is on the exact runtime type, so an object of a class derived from PPCopyPanel
+        ' is treated as nothing to paste.
+        If Me.RBCopyPanel.Tag.GetType() IsNot GetType(PPCopyPanel) Then Return
+
+        objCopyPanelData = Nothing
+        objCopyPanelData = CType(Me.RBCopyPanel.Tag, PPCopyPanel)
+        If objCopyPanelData Is Nothing Then Return
+        If String.IsNullOrEmpty(objCopyPanelData.PanelID) Then Return
+
+        p = Nothing
+        If Me.DockingTabFill.TabPages.Count > 0 Then
+            For Each objActiveTab In Me.DockingTabFill.TabPages
+                objType = objActiveTab.GetType().GetInterface(GetType(IBaseDocument).FullName)
+                If objType IsNot Nothing AndAlso objType.IsInterface Then
+                    Oldpage = CType(objActiveTab, IBaseDocument)
+                    If Oldpage.IsPanelPresent(objCopyPanelData.PanelID) Then
+                        ' The first open tab whose panel with this ID casts to a SmartPanel wins.
+                        ' If the result is Nothing, the search goes on to the next tab.
+                        p = CType(Oldpage.GetPanelByID(objCopyPanelData.PanelID), SmartPanel)
+                        If p IsNot Nothing Then Exit For
+                    End If
+                End If
+            Next
+        End If
+
+        If p Is Nothing Then Return
+        ' A found panel with no child controls is not pasted.
+        If p.Controls.Count <= 0 Then Return
+
+        objReportSheet = Me.CurrentSheet
+        If objReportSheet Is Nothing Then Return
+
+        objReportSheet.Paste(p)
+
+    End Sub
+
 #End Region
 
 #Region "Edit Ribbon"

@@ -3,10 +3,56 @@ Imports Cydalio.Win.Controls
 Partial Public Class SheetSource
 
     ''' <summary>
-    ''' The sheet's layout: the report sheet type it was built from.
+    ''' The sheet as it is now (New Window, Duplicate Sheet, Save): its name, type and direction, its groups in order and
+    ''' their panels, each with its caption and the query its content runs: a pivot table's query builder or pivot data,
+    ''' a rank trend table's rank data; other content keeps the query its panel was made with, an empty panel none.
     ''' </summary>
     Public Overrides Function GetReportSheet() As Cydalio.Solutions.ReportSheetType
-        Return Me.ReportSheetType
+        Dim MySheet As New Cydalio.Solutions.ReportSheetType(Me.Text, Me.ReportSheetType.Tag)
+        MySheet.Type = Me.ReportSheetType.Type
+        MySheet.Direction = If(Me.MainPanel.PanelDirection = SmartPanelGrouper.PanelDirectionEnum.Horizontal, Cydalio.Solutions.PanelDirection.Horizontal, Cydalio.Solutions.PanelDirection.Vertical)
+        For Each MyViewer As SmartPanelViewer In Me.MainPanel.SmartPanelGroups
+            Dim MyGroup As New Cydalio.Solutions.ReportGroupType(MyViewer.Name)
+            For Each MyPanel As SmartPanel In MyViewer.SmartPanels
+                MyGroup.ReportPanelTypes.Add(GetReportPanel(MyPanel))
+            Next
+            MySheet.ReportGroupTypes.Add(MyGroup)
+        Next
+        Return MySheet
+    End Function
+
+    Private Function GetReportPanel(ByVal MyPanel As SmartPanel) As Cydalio.Solutions.ReportPanelType
+        Dim MyOld As Cydalio.Solutions.ReportPanelType = TryCast(MyPanel.Tag, Cydalio.Solutions.ReportPanelType)
+        Dim MyType As Cydalio.Solutions.QueryTypeEnum = Cydalio.Solutions.QueryTypeEnum.Empty
+        Dim MyQuery As Object = Nothing
+        Dim MyMode As Cydalio.Solutions.QueryUsageMode = Cydalio.Solutions.QueryUsageMode.Pivot
+        Dim MyDataSource As Object = Nothing
+        If MyOld IsNot Nothing Then
+            MyType = MyOld.Type : MyQuery = MyOld.Tag : MyMode = MyOld.QueryUsageMode : MyDataSource = MyOld.DataSource
+        End If
+        Dim MyContent As Control = If(MyPanel.Controls.Count > 0, MyPanel.Controls(0), Nothing)
+        Select Case True
+            Case MyContent Is Nothing
+                MyType = Cydalio.Solutions.QueryTypeEnum.Empty : MyQuery = Nothing
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.PivotTable
+                Dim MyTable As Cydalio.Win.OLAP.PivotTable = CType(MyContent, Cydalio.Win.OLAP.PivotTable)
+                MyType = Cydalio.Solutions.QueryTypeEnum.MDXQuery : MyDataSource = MyTable.QueryDataSource
+                If MyTable.ParserBuilder IsNot Nothing Then
+                    MyQuery = MyTable.ParserBuilder.Clone(False)
+                ElseIf MyTable.PivotData IsNot Nothing Then
+                    MyQuery = MyTable.PivotData.Clone()
+                End If
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.RankTrendTable
+                Dim MyData As Cydalio.BIAnalysis.RankStability.RSData = CType(MyContent, Cydalio.Win.OLAP.RankTrendTable).RSData
+                MyType = Cydalio.Solutions.QueryTypeEnum.RankStabilityQuery : MyQuery = MyData : MyMode = Cydalio.Solutions.QueryUsageMode.Normal
+                If MyData IsNot Nothing Then MyDataSource = MyData.DataSource
+        End Select
+        Dim MyReportPanel As New Cydalio.Solutions.ReportPanelType(MyType, MyQuery, If(MyPanel.CPHeaders.Count > 0, MyPanel.CPHeaders(0).Text, MyPanel.Name), MyMode)
+        MyReportPanel.DataSource = MyDataSource
+        If MyOld IsNot Nothing Then
+            MyReportPanel.ID = MyOld.ID : MyReportPanel.PanelID = MyOld.PanelID : MyReportPanel.Description = MyOld.Description
+        End If
+        Return MyReportPanel
     End Function
 
     ''' <summary>

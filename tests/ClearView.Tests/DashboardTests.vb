@@ -1,0 +1,53 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Cydalio.Win.Controls
+Imports Xunit
+
+''' <summary>
+''' A dashboard made from the window's ribbon and filled from the panels' header menus: Paste Panel puts the copied
+''' panel's query into the clicked panel; New Window and Duplicate Sheet carry the sheet as it is now.
+''' </summary>
+Public Class DashboardTests
+    Inherits DashboardWindowTests
+
+    <Fact>
+    Public Sub PastePanelPutsTheCopiedPivotAndRankAnalysisIntoTheDashboardsPanels()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = PasteIntoDashboard()
+        Dim MyPanels As List(Of SmartPanel) = Panels()
+        Dim MyPasted As Cydalio.Win.OLAP.PivotTable = Assert.IsAssignableFrom(Of Cydalio.Win.OLAP.PivotTable)(MyPanels(0).Controls(0))
+        Assert.NotSame(MyTable, MyPasted)
+        Assert.Equal(Cells(MyTable), Cells(MyPasted))
+        Assert.IsAssignableFrom(Of Cydalio.Win.OLAP.RankTrendTable)(MyPanels(1).Controls(0))
+        Assert.Equal(2, MyPanels.Count)
+    End Sub
+
+    Private Shared ReadOnly Filled As String() = {"Panel 1:AdomdPivotTable", "Panel 2:AdomdRankTrendTable"}
+
+    <Fact>
+    Public Sub DuplicateSheetAddsTheSheetAsItIsNow()
+        PasteIntoDashboard()
+        Assert.Equal(Filled, Contents(mvarWindow.CurrentSheet))
+        Click("RBDuplicateSheet")
+        Dim MySheets As List(Of Cydalio.Win.OLAP.Source.CVReportSheet) = CType(mvarWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)().ToList()
+        Assert.Equal(2, MySheets.Count)
+        Assert.Same(MySheets(1), mvarWindow.CurrentSheet)
+        Assert.Equal(MySheets(0).Text, MySheets(1).Text)
+        Assert.Equal(Filled, Contents(MySheets(1)))
+    End Sub
+
+    <Fact>
+    Public Sub NewWindowOpensTheDocumentAsItIsNow()
+        PasteIntoDashboard()
+        Click("RSBNewWindow")
+        Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
+        Try
+            Assert.Equal(Filled, Contents(MyWindow.CurrentSheet))
+        Finally
+            MyWindow.Close()
+        End Try
+    End Sub
+
+End Class
