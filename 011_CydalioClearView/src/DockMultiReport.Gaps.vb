@@ -44,7 +44,7 @@ Partial Public Class DockMultiReport
     End Function
 
     ''' <summary>
-    ''' Exports the pivot tables of the document (or of the current panel only) to an Excel file;
+    ''' Exports the grids of the document (or of the current panel only) to an Excel file;
     ''' with MyShowDialog the user picks the file, else it goes to the temporary folder.
     ''' </summary>
     Public Overrides Sub ExportToExcel(Optional ByVal MySelectedPanel As Boolean = False, Optional ByVal MyShowDialog As Boolean = True)
@@ -61,7 +61,7 @@ Partial Public Class DockMultiReport
     End Sub
 
     ''' <summary>
-    ''' The document's pivot tables written to an Excel file in the temporary folder, whose path is
+    ''' The document's grids written to an Excel file in the temporary folder, whose path is
     ''' returned for a mail attachment.
     ''' </summary>
     Public Overrides Function GetExcelMailFile() As String
@@ -73,20 +73,41 @@ Partial Public Class DockMultiReport
     Private Sub WriteExcelFile(ByVal MySelectedPanel As Boolean, ByVal MyFileName As String)
         Dim myBook As New CVExcel
         If MySelectedPanel Then
-            If Me.CurrentSheet IsNot Nothing AndAlso Me.CurrentSheet.PivotTable IsNot Nothing Then myBook.SaveSheet(Me.CurrentSheet.PivotTable)
+            If Me.CurrentSheet IsNot Nothing Then SaveGridSheet(myBook, Me.CurrentSheet.CurrentPanel)
         Else
             For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
                 If mySheet.MainPanel.SmartPanelGroups Is Nothing Then Continue For
                 For Each myViewer As Win.Controls.SmartPanelViewer In mySheet.MainPanel.SmartPanelGroups
                     If myViewer.SmartPanels Is Nothing Then Continue For
                     For Each myPanel As Win.Controls.SmartPanel In myViewer.SmartPanels
-                        If myPanel.Controls.Count > 0 AndAlso TypeOf myPanel.Controls(0) Is Win.OLAP.PivotTable Then myBook.SaveSheet(CType(myPanel.Controls(0), Win.OLAP.PivotTable))
+                        SaveGridSheet(myBook, myPanel)
                     Next
                 Next
             Next
         End If
         myBook.Save(MyFileName)
     End Sub
+
+    ''' <summary>
+    ''' The cells of the panel's grid (a pivot, rank trend, SQL or DAX table, or the grid a segmentation shows) on a
+    ''' sheet of the book named after the panel's caption; a panel without a grid adds none.
+    ''' </summary>
+    Private Sub SaveGridSheet(ByVal MyBook As CVExcel, ByVal MyPanel As Win.Controls.SmartPanel)
+        If MyPanel Is Nothing OrElse MyPanel.Controls.Count = 0 Then Exit Sub
+        Dim myGrid As C1.Win.C1FlexGrid.C1FlexGrid = TryCast(MyPanel.Controls(0), C1.Win.C1FlexGrid.C1FlexGrid)
+        If myGrid Is Nothing Then myGrid = FindGrid(MyPanel.Controls(0))
+        If myGrid Is Nothing Then Exit Sub
+        MyBook.SaveSheet(myGrid, If(MyPanel.CPHeaders.Count > 0, MyPanel.CPHeaders(0).Text, MyPanel.Name))
+    End Sub
+
+    Private Function FindGrid(ByVal MyParent As Control) As C1.Win.C1FlexGrid.C1FlexGrid
+        For Each myChild As Control In MyParent.Controls
+            If TypeOf myChild Is C1.Win.C1FlexGrid.C1FlexGrid AndAlso CType(myChild, C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count > 0 Then Return CType(myChild, C1.Win.C1FlexGrid.C1FlexGrid)
+            Dim myGrid As C1.Win.C1FlexGrid.C1FlexGrid = FindGrid(myChild)
+            If myGrid IsNot Nothing Then Return myGrid
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' Prepares a new document after its designer controls exist: its tab menu.

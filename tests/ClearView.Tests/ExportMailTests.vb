@@ -1,0 +1,58 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Cydalio.Win.Controls
+Imports Xunit
+
+''' <summary>
+''' The dashboard of a pivot and a rank analysis exported from the ribbon: Export to Excel writes each grid panel's cells
+''' on a sheet of its own; Send as Excel hands the workbook to the mail client, whose stand-in writes the message with
+''' the workbook attached.
+''' </summary>
+Public Class ExportMailTests
+    Inherits DashboardWindowTests
+
+    Private Shared Function Text(ByVal MyGrid As C1.Win.C1FlexGrid.C1FlexGrid) As String()
+        Return Enumerable.Range(0, MyGrid.Rows.Count).SelectMany(Function(r) Enumerable.Range(0, MyGrid.Cols.Count).Select(Function(c) Convert.ToString(MyGrid(r, c)))).ToArray()
+    End Function
+
+    Private Shared Function Text(ByVal MySheet As NPOI.SS.UserModel.ISheet, ByVal MyRows As Integer, ByVal MyCols As Integer) As String()
+        Return Enumerable.Range(0, MyRows).SelectMany(Function(r) Enumerable.Range(0, MyCols).Select(Function(c) If(MySheet.GetRow(r)?.GetCell(c) Is Nothing, "", MySheet.GetRow(r).GetCell(c).ToString()))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ExportToExcelWritesEveryGridPanelsCells()
+        PasteIntoDashboard()
+        Dim MyFile As String = Path.Combine(Path.GetTempPath(), CType(mvarWindow.CurrentDocument, Control).Text & ".xls")
+        File.Delete(MyFile)
+        Click("RBSaveAsExcel")
+        Dim MyGrids As List(Of C1.Win.C1FlexGrid.C1FlexGrid) = Panels().Select(Function(p) CType(p.Controls(0), C1.Win.C1FlexGrid.C1FlexGrid)).ToList()
+        Using MyStream As FileStream = File.OpenRead(MyFile)
+            Dim MyBook As New NPOI.HSSF.UserModel.HSSFWorkbook(MyStream)
+            Assert.Equal(New String() {"Panel 1", "Panel 2"}, Enumerable.Range(0, MyBook.NumberOfSheets).Select(Function(i) MyBook.GetSheetName(i)))
+            For i As Integer = 0 To 1
+                Assert.Equal(Text(MyGrids(i)), Text(MyBook.GetSheetAt(i), MyGrids(i).Rows.Count, MyGrids(i).Cols.Count))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SendAsExcelWritesTheMessageWithTheWorkbookAttached()
+        PasteIntoDashboard()
+        Dim MyName As String = CType(mvarWindow.CurrentDocument, Control).Text & ".xls"
+        Dim MyMessage As String = Path.Combine(Outlook.MailItem.Folder, MyName & ".eml")
+        File.Delete(MyMessage)
+        Click("RBSendMailExcel")
+        Try
+            Dim MyText As String = File.ReadAllText(MyMessage)
+            Assert.Contains("Subject: " & MyName, MyText)
+            Dim MyPart As String = MyText.Substring(MyText.IndexOf("filename=""" & MyName & """"))
+            MyPart = MyPart.Substring(MyPart.IndexOf(vbCrLf & vbCrLf) + 4)
+            Dim MyAttached As Byte() = Convert.FromBase64String(MyPart.Substring(0, MyPart.IndexOf("--")))
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Path.GetTempPath(), MyName)), MyAttached)
+        Finally
+            File.Delete(MyMessage)
+        End Try
+    End Sub
+
+End Class
