@@ -379,13 +379,58 @@ Namespace C1.Win.C1Chart
         Public Property Rounding As Integer
     End Class
 
+    ''' <summary>A part of a chart whose settings the chart draws: a change of one draws the chart again.</summary>
+    Public MustInherit Class ChartSetting
+        Friend mChart As C1Chart
+        Protected Sub Changed()
+            If mChart IsNot Nothing Then mChart.Invalidate()
+        End Sub
+    End Class
+
     ''' <summary>Colors, font, alignment and border of a chart element.</summary>
     Public Class Style
-        Public Property BackColor As Color = Color.Transparent
-        Public Property BackColor2 As Color = Color.Transparent
-        Public Property ForeColor As Color = Color.Black
+        Inherits ChartSetting
+        Private mBackColor As Color = Color.Transparent
+        Public Property BackColor As Color
+            Get
+                Return mBackColor
+            End Get
+            Set(value As Color)
+                mBackColor = value
+                Changed()
+            End Set
+        End Property
+        Private mBackColor2 As Color = Color.Transparent
+        Public Property BackColor2 As Color
+            Get
+                Return mBackColor2
+            End Get
+            Set(value As Color)
+                mBackColor2 = value
+                Changed()
+            End Set
+        End Property
+        Private mForeColor As Color = Color.Black
+        Public Property ForeColor As Color
+            Get
+                Return mForeColor
+            End Get
+            Set(value As Color)
+                mForeColor = value
+                Changed()
+            End Set
+        End Property
         Public Property TextColor As Color = Color.Black
-        Public Property Font As Font = SystemFonts.DefaultFont
+        Private mFont As Font = SystemFonts.DefaultFont
+        Public Property Font As Font
+            Get
+                Return mFont
+            End Get
+            Set(value As Font)
+                mFont = value
+                Changed()
+            End Set
+        End Property
         Public Property GradientStyle As GradientStyleEnum
         Public Property HatchStyle As HatchStyleEnum = HatchStyleEnum.None
         Public Property HorizontalAlignment As AlignHorzEnum = AlignHorzEnum.Center
@@ -402,14 +447,6 @@ Namespace C1.Win.C1Chart
         Public Property ShapeLine As Boolean
         Public ReadOnly Property Border As New Border()
         Public ReadOnly Property Margins As New Margins()
-    End Class
-
-    ''' <summary>A part of a chart whose settings the chart draws: a change of one draws the chart again.</summary>
-    Public MustInherit Class ChartSetting
-        Friend mChart As C1Chart
-        Protected Sub Changed()
-            If mChart IsNot Nothing Then mChart.Invalidate()
-        End Sub
     End Class
 
     Public Class Title
@@ -1146,7 +1183,17 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property Style As New Style()
         ''' <summary>The chart's saved layout, as the designer's resources hold it (kept, not read).</summary>
         Public Property PropBag As String
+        Private mColorGeneration As ColorGeneration
+        ''' <summary>The colour scheme of the series that set no colour of their own: a change draws the chart again.</summary>
         Public Property ColorGeneration As ColorGeneration
+            Get
+                Return mColorGeneration
+            End Get
+            Set(value As ColorGeneration)
+                mColorGeneration = value
+                Invalidate()
+            End Set
+        End Property
         Public Property ToolTip As ToolTip
 
         Friend Class PlottedPoint
@@ -1166,6 +1213,9 @@ Namespace C1.Win.C1Chart
             Legend.mChart = Me
             Header.mChart = Me
             Footer.mChart = Me
+            For Each MyStyle As Style In {Header.Style, Footer.Style, Legend.Style, ChartArea.Style, Style}
+                MyStyle.mChart = Me
+            Next
             DoubleBuffered = True
             SetStyle(ControlStyles.ResizeRedraw, True)
             BackColor = Color.White
@@ -1218,11 +1268,19 @@ Namespace C1.Win.C1Chart
 
         Private Shared ReadOnly Palette As Color() = {Color.SteelBlue, Color.IndianRed, Color.SeaGreen, Color.Goldenrod, Color.MediumPurple, Color.DarkOrange, Color.Teal, Color.SlateGray, Color.OliveDrab, Color.Crimson}
 
-        Friend Shared Function SeriesColor(s As ChartDataSeries, index As Integer) As Color
+        ''' <summary>
+        ''' A series' own colour, else its colour in the chart's scheme: the palette from its start (Default), in grey
+        ''' shades (Grayscale), or from the scheme's own place in the palette for the others.
+        ''' </summary>
+        Friend Function SeriesColor(s As ChartDataSeries, index As Integer) As Color
             If Not s.FillStyle.Color1.IsEmpty Then Return s.FillStyle.Color1
             If Not s.LineStyle.Color.IsEmpty Then Return s.LineStyle.Color
             If Not s.SymbolStyle.Color.IsEmpty Then Return s.SymbolStyle.Color
-            Return Palette(index Mod Palette.Length)
+            If ColorGeneration = ColorGeneration.Grayscale Then
+                Dim MyShade As Integer = 64 + (index * 40) Mod 160
+                Return Color.FromArgb(MyShade, MyShade, MyShade)
+            End If
+            Return Palette((index + CInt(ColorGeneration)) Mod Palette.Length)
         End Function
 
         ''' <summary>Plain drawing: header and footer, legend, axes with their range and the series of each visible group.</summary>
