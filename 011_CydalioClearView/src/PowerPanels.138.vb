@@ -204,6 +204,7 @@ Partial Public Class PowerPanels
         If Me.PivotGraph IsNot Nothing Then Me.InitialiseHeaderFooterMenus()
         Me.RCTAnalysis.Visible = MyHasTable OrElse Me.SegmentationControl IsNot Nothing OrElse Me.DistributionAnalysis IsNot Nothing
         Me.RTRankTrend.Visible = Me.RankTrendTable IsNot Nothing
+        If Me.SegmentationControl IsNot Nothing Then Me.PrepareSegAnalysisMenus()
         If Me.RankTrendTable IsNot Nothing Then Me.InitialiseRankTrendMenus(Me.RankTrendTable)
         Me.RBSave.Enabled = MyHasDocument
         Me.RBSaveAs.Enabled = MyHasDocument

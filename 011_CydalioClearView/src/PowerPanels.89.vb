@@ -10,17 +10,17 @@ Partial Public Class PowerPanels
     Friend Sub PrepareSegAnalysisMenus()
         ' Segmentation
         mvarFirstPass = True
-        ' An empty measure group is the sign that nothing has been built yet. The guard assumes
-        ' this group is filled only here; otherwise the fields stay unset. It also keeps later
-        ' calls from adding the items and click handlers a second time.
-        If RGSegmentationMeasure.Items.Count = 0 Then
+        ' A missing measure button is the sign that nothing has been built yet (the designer puts
+        ' the explorer button in the measure group). It also keeps later calls from adding the
+        ' items and click handlers a second time.
+        If RSBSegSelectedMeasure Is Nothing Then
             RSBSegSelectedMeasure = New C1.Win.C1Ribbon.RibbonSplitButton()
             ' Icons are taken from the shared image lists by position, so reordering those lists
             ' changes these icons. An index past the end of a list throws.
             RSBSegSelectedMeasure.SmallImage = Me.ImageList16.Images(54)
             RSBSegSelectedMeasure.Text = "(none)"
             RSBSegSelectedMeasure.Name = "RSBSegmentation3Selected"
-            RGSegmentationMeasure.Items.Add(RSBSegSelectedMeasure)
+            RGSegmentationSelectedMeasure3.Items.Add(RSBSegSelectedMeasure)
             ' Every control built here starts hidden; this method never makes any of them visible.
             RSBSegSelectedMeasure.Visible = False
 
@@ -45,9 +45,9 @@ Partial Public Class PowerPanels
 
             ' The type toggles are added in this order: simple, contribution, members. That order
             ' is their order in the group.
-            RGSegmentationType.Items.Add(RTBSegTypeSimple)
-            RGSegmentationType.Items.Add(RTBSegTypeContribution)
-            RGSegmentationType.Items.Add(RTBSegTypeMembers)
+            RGSegementationBasedOn3.Items.Add(RTBSegTypeSimple)
+            RGSegementationBasedOn3.Items.Add(RTBSegTypeContribution)
+            RGSegementationBasedOn3.Items.Add(RTBSegTypeMembers)
 
             RBSegViewSimulationSource = New C1.Win.C1Ribbon.RibbonButton()
             RBSegViewDefault = New C1.Win.C1Ribbon.RibbonButton()
@@ -78,17 +78,17 @@ Partial Public Class PowerPanels
 
             ' The simulation source button comes first and is set apart by a separator from the
             ' three view buttons. A second separator divides those from the segment toolbar.
-            RGSegmentationView.Items.Add(RBSegViewSimulationSource)
-            RGSegmentationView.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
-            RGSegmentationView.Items.Add(RBSegViewDefault)
-            RGSegmentationView.Items.Add(RBSegViewContribution)
-            RGSegmentationView.Items.Add(RBSegViewMembers)
-            RGSegmentationView.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+            RGSegementation3View.Items.Add(RBSegViewSimulationSource)
+            RGSegementation3View.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
+            RGSegementation3View.Items.Add(RBSegViewDefault)
+            RGSegementation3View.Items.Add(RBSegViewContribution)
+            RGSegementation3View.Items.Add(RBSegViewMembers)
+            RGSegementation3View.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
 
             ' The toolbar keeps the segment label and the A to J toggles together in one row
             ' inside the view group.
             RTSegViewSelected = New C1.Win.C1Ribbon.RibbonToolBar()
-            RGSegmentationView.Items.Add(RTSegViewSelected)
+            RGSegementation3View.Items.Add(RTSegViewSelected)
 
             RLSegViewSegments = New C1.Win.C1Ribbon.RibbonLabel()
             RTBSegViewSelectedA = New C1.Win.C1Ribbon.RibbonToggleButton()

@@ -58,8 +58,8 @@ Partial Public Class PowerPanels
         If Not MySender.Parent.GetType Is GetType(SmartPanel) Then Return
         '>Get the panel.
         panelSender = DirectCast(MySender.Parent, SmartPanel)
-        ' The panel's Tag must hold a String or Nothing, or DirectCast throws.
-        PanelID = DirectCast(panelSender.Tag, String)
+        ' The panel's ID (its Tag holds its report panel type, not a string).
+        PanelID = panelSender.ID
         If String.IsNullOrEmpty(PanelID) Then Return
 
         Select Case MyProperty
@@ -115,8 +115,9 @@ Partial Public Class PowerPanels
                 Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionError
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim parentPanel As SmartPanel = DirectCast(MySender.Parent, SmartPanel)
-                    If parentPanel.Controls.Count > 0 AndAlso parentPanel.Controls(0).Visible Then
-                        parentPanel.Controls(0).Visible = False
+                    ' Controls(0) of the panel is the segmentation itself: it stays shown with its result.
+                    If parentPanel.Controls.Count > 0 AndAlso Not parentPanel.Controls(0).Visible Then
+                        parentPanel.Controls(0).Visible = True
                     End If
                 End If
                 ' A failure is recorded only when the data is exactly an ApplicationError. Any
@@ -152,6 +153,8 @@ Partial Public Class PowerPanels
                 SetPanelProgress("Executing query...", True)
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCompleted
                 SetPanelProgress(String.Empty, False)
+                ' The segmentation tab follows the control whose query has completed.
+                Me.InitialiseRibbon()
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelling
                 SetPanelProgress("Cancelling query...", True)
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelled

@@ -102,9 +102,8 @@ Namespace BIAnalysis.Segmentation
             ' snapshots.
             If Not Me.CanFireEvents Then Exit Sub
 
-            ' The parent must be a Form or Nothing. DirectCast throws for any other container
-            ' type.
-            obj = DirectCast(Me.Parent, Form)
+            ' The form that holds the control (its parent is the panel it shows in).
+            obj = Me.FindForm()
             If obj IsNot Nothing Then
                 ' The event is forwarded only when the form implements ISegmentationControlEvents.
                 mySegmentationEventsInterface = obj.GetType.GetInterface(GetType(ISegmentationControlEvents).FullName)

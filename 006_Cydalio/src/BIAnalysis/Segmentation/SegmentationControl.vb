@@ -66,7 +66,8 @@ Partial Public MustInherit Class SegmentationControl
     Protected mvarDataSource As DataSource
     Protected mvarPivotParameters As PivotParameters
     Protected mvarIsBusy As Boolean
-    Protected mvarCanFireEvents As Boolean
+    ' Events go to the form holding the control, as the other queries' tables send theirs, until turned off.
+    Protected mvarCanFireEvents As Boolean = True
 
 #End Region
 

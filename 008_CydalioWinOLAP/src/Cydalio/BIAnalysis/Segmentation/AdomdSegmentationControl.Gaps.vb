@@ -64,6 +64,9 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
             If mvarAdomdMDXResult IsNot Nothing Then mvarAdomdMDXResult.Dispose()
             mvarAdomdMDXResult = New AdomdMDXResult(mvarDataSource.Cube)
             mvarAdomdMDXResult.MdxCommand = MyMdx
+            ' In the background, as the rank trend table runs its query, so that the result reaches
+            ' the form once the control is on its panel.
+            mvarAdomdMDXResult.ExecuteInNewThread = True
             mvarIsBusy = True
             mvarAdomdMDXResult.ExecuteQuery()
         End Sub
