@@ -223,7 +223,7 @@ Partial Public Class SolutionClient
                 ' remaining server.
                 For MyRange = 0 To mvarReportServers.Count - 1
 
-                    myServerElement = mvarDocument.CreateElement("Server")
+                    myServerElement = mvarDocument.CreateElement("ReportServer")
                     mvarReportServersNode.AppendChild(myServerElement)
 
                     myElement = mvarDocument.CreateElement("DisplayName")
