@@ -33,7 +33,7 @@ Partial Public Class AdomdPivotTable
     ''' with children, the drill menus; for one below its hierarchy's top, collapse it (or its whole
     ''' level) into its parent; its hierarchy's members picked again in the design hierarchy dialog;
     ''' and, when its axis shows another hierarchy too, its hierarchy moved to the filter with the
-    ''' member as its filter; rows and columns changed over. Shown at the mouse.
+    ''' member as its filter; rows and columns changed over; the cube's actions on the member. Shown at the mouse.
     ''' </summary>
     Private Sub OnShowPopupMenuForMember(ByVal MyMouseRow As Integer, ByVal MyMouseCol As Integer, ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member, ByVal e As System.Windows.Forms.MouseEventArgs)
         If MyMember Is Nothing Then Exit Sub
@@ -64,6 +64,15 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Items.Add(New ToolStripMenuItem("Add/Remove Members...", Nothing, AddressOf OnAddRemoveMembers) With {.Tag = MyHierarchy})
         If Me.GetAxisParser(MyAxis).ParserHierarchies.Count > 1 Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Move to Filter", Nothing, AddressOf OnMoveMemberToFilter) With {.Tag = MyMember})
         If mvarParserBuilder.IsChangesAxisEnabled Then Me.PopupMenu.Items.Add(New ToolStripMenuItem("Change Axis", Nothing, AddressOf OnChangeAxis))
+        Dim MyActions As Cydalio.Connectors.Olap.Actions = CType(Me.Cube, Cydalio.Connectors.Olap.Cube).GetActions(MyMember.UniqueName, Cydalio.Connectors.Olap.ActionCoordinateTypeEnum.LevelMembers, Cydalio.Connectors.Olap.ActionInvocationTypeEnum.All)
+        If MyActions IsNot Nothing AndAlso MyActions.Count > 0 Then
+            Dim MyActionsMenu As New ToolStripMenuItem("Actions...")
+            For Each MyAction As Cydalio.Connectors.Olap.Action In MyActions
+                MyActionsMenu.DropDownItems.Add(New ToolStripMenuItem(MyAction.Caption, Nothing, AddressOf OnRunAction) With {.Tag = MyAction})
+            Next
+            Me.PopupMenu.Items.Add(New ToolStripSeparator)
+            Me.PopupMenu.Items.Add(MyActionsMenu)
+        End If
         Me.PopupMenu.Show(Me, e.Location)
     End Sub
 
@@ -172,20 +181,13 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
-    ''' An action of the cell's menu: a URL action goes to the host (RunAction); a drill-through
-    ''' action opens the drill-through window, which runs its rows on the cube's connection.
+    ''' An action of the cell's or a member's menu goes to the host (RunAction), which opens a URL
+    ''' action's page and a drill-through action's rows (FormDrillThrough, with their Excel export).
     ''' </summary>
     Private Sub OnRunAction(ByVal MySender As Object, ByVal e As EventArgs)
         Dim MyAction As Cydalio.Connectors.Olap.Action = TryCast(TryCast(MySender, ToolStripItem)?.Tag, Cydalio.Connectors.Olap.Action)
         If MyAction Is Nothing Then Exit Sub
-        If MyAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.Url Then
-            Me.OnPropertyChanged(Me, PivotTableEvents.RunAction, MyAction)
-        ElseIf MyAction.Type = Cydalio.Connectors.Olap.ActionTypeEnum.DrillThrough Then
-            Using MyForm As New Cydalio.Win.OLAP.Source.OlapDrillThrough(Me) With {.OlapAction = MyAction, .ColorSchema = Me.ColorSchema}
-                MyForm.InitialiseControls()
-                MyForm.ShowDialog(Me)
-            End Using
-        End If
+        Me.OnPropertyChanged(Me, PivotTableEvents.RunAction, MyAction)
     End Sub
 
     ''' <summary>

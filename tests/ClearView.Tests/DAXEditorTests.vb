@@ -31,18 +31,28 @@ Public Class DAXEditorTests
         Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(1, MyTable.Cols.Count - 1).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
     End Function
 
-    ''' <summary>Runs MyAction on the first open form MyFound accepts, once it shows, while MyOpen (which shows it modally) runs.</summary>
+    ''' <summary>
+    ''' Runs MyAction on the first open form MyFound accepts, once it shows, while MyOpen (which shows it modally) runs;
+    ''' a failure of MyAction closes the form and is thrown once MyOpen returns.
+    ''' </summary>
     Friend Shared Sub WhileShown(ByVal MyFound As Func(Of Form, Boolean), ByVal MyAction As Action(Of Form), ByVal MyOpen As Action)
+        Dim MyFailure As Exception = Nothing
         Using MyTimer As New Timer With {.Interval = 100}
             AddHandler MyTimer.Tick, Sub()
                                          Dim MyForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso MyFound(f))
                                          If MyForm Is Nothing Then Exit Sub
                                          MyTimer.Stop()
-                                         MyAction(MyForm)
+                                         Try
+                                             MyAction(MyForm)
+                                         Catch MyError As Exception
+                                             MyFailure = MyError
+                                             MyForm.Close()
+                                         End Try
                                      End Sub
             MyTimer.Start()
             MyOpen()
         End Using
+        If MyFailure IsNot Nothing Then Throw New InvalidOperationException("In the form shown: " & MyFailure.Message, MyFailure)
     End Sub
 
     ''' <summary>Opens the DAX editor from the data source's menu in the Solutions explorer and acts in it.</summary>

@@ -598,7 +598,7 @@ Namespace Global.Cydalio.ClearView
                 Case PivotTableEvents.EndLayout
                     SetPanelProgress(My.Resources.Ready, False)
 
-                Case PivotTableEvents.ExtendGrid
+                Case PivotTableEvents.ExtendGrid, PivotTableEvents.RunAction
                     RunAction(MyData)
 
                 ' BeginExtendGraph, EndExtendGraph and ExtendGraph all explore the measure they
