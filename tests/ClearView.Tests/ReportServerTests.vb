@@ -14,7 +14,7 @@ Imports OM = Cydalio.ReportingServices.ObjectModel
 ''' The Report Servers explorer of the main window over the report server stand-in (stubs/ReportServer), started on a free
 ''' port over a catalogue folder of the test's own: a server registers (an address that is no URI is refused with an
 ''' error), connects and lists its catalogue, a folder is made and deleted, the window's pivot table is saved as an RDL
-''' report through Save As MS Report, and a report is viewed in a panel. Each step right-clicks a node and clicks the
+''' report through Save As MS Report, and a report is viewed in a panel with the shared data source beside it. Each step right-clicks a node and clicks the
 ''' explorer's menu item, answering the dialogs it opens as a user does.
 ''' </summary>
 Public Class ReportServerTests
@@ -207,11 +207,12 @@ Public Class ReportServerTests
     End Sub
 
     <Fact>
-    Public Sub ViewShowsTheReportOfTheServerInAPanelWithItsDataSource()
+    Public Sub ViewShowsTheReportOfTheServerInAPanelWithItsSharedDataSource()
+        File.WriteAllText(Path.Combine(mvarCatalog, "Cube.rds"),
+            "<RptDataSource Name=""Cube""><ConnectionProperties><Extension>OLEDB-MD</Extension><ConnectString>Data Source=SampleCube.xml</ConnectString></ConnectionProperties></RptDataSource>")
         File.WriteAllText(Path.Combine(mvarCatalog, "Totals.rdl"),
             "<Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2003/10/reportdefinition""><DataSources><DataSource Name=""Cube"">" &
-            "<ConnectionProperties><DataProvider>OLEDB-MD</DataProvider><ConnectString>Data Source=SampleCube.xml</ConnectString></ConnectionProperties>" &
-            "</DataSource></DataSources><DataSets><DataSet Name=""Totals""><Fields><Field Name=""Quantity""><DataField>[Measures].[Quantity]</DataField></Field></Fields>" &
+            "<DataSourceReference>Cube</DataSourceReference></DataSource></DataSources><DataSets><DataSet Name=""Totals""><Fields><Field Name=""Quantity""><DataField>[Measures].[Quantity]</DataField></Field></Fields>" &
             "<Query><DataSourceName>Cube</DataSourceName><CommandText>SELECT FROM [Sales]</CommandText></Query></DataSet></DataSets><Body><Height>1in</Height></Body><Width>1in</Width></Report>")
         RegisterAndConnect()
 
