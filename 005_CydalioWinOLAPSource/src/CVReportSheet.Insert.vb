@@ -27,10 +27,10 @@ Partial Public MustInherit Class CVReportSheet
         Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyDataSource, MyPivotData))
     End Sub
 
-    ' A segmentation names no cube: it runs on the data source of the sheet's pivot table.
+    ' A segmentation runs on the data source it was designed on, else on that of the sheet's pivot table.
     Public Sub AddSegmentation(ByVal MySAData As Cydalio.BIAnalysis.Segmentation.SAData)
         If MySAData Is Nothing Then Exit Sub
-        Dim MyDataSource As DataSource = Me.GetDataSource(Nothing)
+        Dim MyDataSource As DataSource = If(MySAData.DataSource, Me.GetDataSource(Nothing))
         If MyDataSource Is Nothing Then Exit Sub
         Me.ShowOnCurrentPanel(Cydalio.BIAnalysis.Segmentation.AdomdSegmentationControl.CreateInstance(MyDataSource, MySAData))
     End Sub
