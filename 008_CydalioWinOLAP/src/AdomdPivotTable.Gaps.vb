@@ -504,6 +504,12 @@ Partial Public Class AdomdPivotTable
                         Me(MyRow, MyColumn) = If(Not String.IsNullOrEmpty(MyFormat) AndAlso IsNumeric(MyCell.Value), Format(CDbl(MyCell.Value), MyFormat), If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue))
                     Next
                 Next
+                Me.DisplayIconSets(CType(MyObject, Cydalio.Olap.Data.PivotMeasure))
+            Case PivotTableOperations.IconSets_None, PivotTableOperations.IconSets_Series, PivotTableOperations.IconSets_Set
+                ' The measure's icon set applies to nothing, to each series or to the whole set.
+                If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
+                CType(MyObject, Cydalio.Olap.Data.PivotMeasure).IconSetFormatting.IconSetAppliesEnum = If(MyOperation = PivotTableOperations.IconSets_Set, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Set, If(MyOperation = PivotTableOperations.IconSets_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None))
+                Me.DisplayIconSets(CType(MyObject, Cydalio.Olap.Data.PivotMeasure))
             Case PivotTableOperations.Segmentation_Run
                 Me.RunSegmentationAnalysis(MyObject)
             Case PivotTableOperations.Exception_Create
@@ -740,6 +746,52 @@ Partial Public Class AdomdPivotTable
         Dim MyMdxCommand As String = CStr(mvarParserBuilder)
         If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
     End Sub
+
+#End Region
+
+#Region " Icon sets "
+
+    ''' <summary>
+    ''' Gives each data cell of the measure the icon (of the host's ImageList16, five to a set as the rules dialog shows
+    ''' them) of the first rule of its icon set whose bounds its value meets: its percent between the least and greatest
+    ''' value of its column (series) or of all the measure's cells (set), or the value itself for a Number rule; no icon
+    ''' where no rule is met or the icon set applies to nothing.
+    ''' </summary>
+    Private Sub DisplayIconSets(ByVal MyMeasure As Cydalio.Olap.Data.PivotMeasure)
+        Dim MyFormatting As Cydalio.Olap.Data.IconSetFormatting = MyMeasure.IconSetFormatting
+        Dim MyCells As New List(Of Tuple(Of Integer, Integer, Double))
+        For MyRow As Integer = mvarStartRow To Me.Rows.Count - 1
+            For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = TryCast(Me.GetUserData(MyRow, MyColumn), Microsoft.AnalysisServices.AdomdClient.Cell)
+                If MyCell IsNot Nothing AndAlso IsNumeric(MyCell.Value) AndAlso Me.GetPivotMeasure(MyRow, MyColumn) Is MyMeasure Then MyCells.Add(Tuple.Create(MyRow, MyColumn, CDbl(MyCell.Value)))
+            Next
+        Next
+        Dim MyFirstIcon As Integer = If(MyFormatting.IconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Arrows5, 161, If(MyFormatting.IconSetsEnum = Cydalio.Olap.Data.IconSetsEnum.Boxes5, 166, 171))
+        For Each MyCell As Tuple(Of Integer, Integer, Double) In MyCells
+            Dim MyImage As Image = Nothing
+            If MyFormatting.IconSetAppliesEnum <> Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None AndAlso Me.ImageList16 IsNot Nothing Then
+                Dim MyScope As List(Of Double) = MyCells.Where(Function(O) MyFormatting.IconSetAppliesEnum = Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Set OrElse O.Item2 = MyCell.Item2).Select(Function(O) O.Item3).ToList()
+                Dim MyPercent As Double = If(MyScope.Max() = MyScope.Min(), 100, 100 * (MyCell.Item3 - MyScope.Min()) / (MyScope.Max() - MyScope.Min()))
+                For Each MyRule As Cydalio.Olap.Data.IconSetFormattingRule In MyFormatting.IconSetFormattingRules
+                    Dim MyValue As Double = If(MyRule.Type = Cydalio.Olap.Data.IconSetsRuleTypeEnum.Number, MyCell.Item3, MyPercent)
+                    If IsRuleMet(MyValue, MyRule.Operator1, MyRule.Value1) AndAlso IsRuleMet(MyValue, MyRule.Operator2, MyRule.Value2) AndAlso MyFirstIcon + CInt(MyRule.Rule) < Me.ImageList16.Images.Count Then
+                        MyImage = Me.ImageList16.Images(MyFirstIcon + CInt(MyRule.Rule))
+                        Exit For
+                    End If
+                Next
+            End If
+            Me.SetCellImage(MyCell.Item1, MyCell.Item2, MyImage)
+        Next
+    End Sub
+
+    Private Shared Function IsRuleMet(ByVal MyValue As Double, ByVal MyOperator As Cydalio.Olap.Data.IconSetsRuleOperatorEnum, ByVal MyBound As Double) As Boolean
+        Select Case MyOperator
+            Case Cydalio.Olap.Data.IconSetsRuleOperatorEnum.GreaterThan : Return MyValue > MyBound
+            Case Cydalio.Olap.Data.IconSetsRuleOperatorEnum.GreaterThanorEqual : Return MyValue >= MyBound
+            Case Cydalio.Olap.Data.IconSetsRuleOperatorEnum.LessThan : Return MyValue < MyBound
+        End Select
+        Return MyValue <= MyBound
+    End Function
 
 #End Region
 

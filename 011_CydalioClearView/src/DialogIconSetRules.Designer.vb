@@ -1,4 +1,3 @@
-' Left out (README): the icon-set rules dialog: called only by IconSetRuleSource and left-out pieces.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class DialogIconSetRules
   Inherits C1.Win.C1Ribbon.C1RibbonForm

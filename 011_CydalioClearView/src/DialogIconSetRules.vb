@@ -1,4 +1,3 @@
-' Left out (README): the icon-set rules dialog: called only by IconSetRuleSource and left-out pieces.
 Partial Public Class DialogIconSetRules
 #Region "Standard Dialog Initialisations"
   Private mvarFirstPass As Boolean = True

@@ -1,4 +1,3 @@
-' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
 Imports Cydalio.Olap.Data
 Imports C1.Win.C1InputPanel
 
@@ -93,6 +92,7 @@ Partial Public Class IconSetRuleSource
             mvarInitialised = True
             mvarDialogFormatting = MyDialogFormatting
             InputPanelIconSetsManager.SetFonts(Me)
+            InitialiseIcons()
         End If
 
     End Sub

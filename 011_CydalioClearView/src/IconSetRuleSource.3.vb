@@ -1,4 +1,4 @@
-' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
+' Left out (README): InitialiseIcons of another design of the rules dialog (its ParentDialog, ConditionalFormat, IconSet, IconRule, picIcon, nudValue1/2); written plainly in IconSetRuleSource.Gaps.vb.
 #Region "Imports statements"
 
 Imports System.Drawing

@@ -1,4 +1,3 @@
-' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
 Partial Public Class IconSetRuleSource
     Inherits System.Windows.Forms.UserControl
 
@@ -14,7 +13,7 @@ Partial Public Class IconSetRuleSource
     ''' One handler serves all six buttons. Greater-than choices set the low operator, less-than
     ''' choices set the high operator, and Number or Percent sets the rule type.
     ''' </summary>
-    Private Sub btnGreaterThanorEqual_Click(ByVal MySender As Object, ByVal e As EventArgs)
+    Private Sub btnGreaterThanorEqual_Click(ByVal MySender As Object, ByVal e As EventArgs) Handles btnGreaterThanorEqual.Click, btnGreaterThan.Click, btnLessThanorEqual.Click, btnLessThan.Click, btnNumber.Click, btnPercent.Click
         Dim NewClick As Boolean = True
 
         ' NewClick is always True, so each Case tests whether its Is comparison is True. Only the

@@ -1,4 +1,3 @@
-' Left out (README): the icon-set rules editor: called only by DialogIconSetRules and left-out pieces.
 Imports Cydalio.Olap.Data
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _

@@ -7,38 +7,6 @@ Imports Cydalio.BIAnalysis.Segmentation
 
 Partial Public Class PowerPanels
 
-    Private Sub OnIconSetsClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        Try
-            If MySender Is Nothing Then Exit Sub
-
-            'Proceed only if there is a currently selected PT Cell
-            If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
-            If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
-            'Proceed only if the single cell is a measure
-            If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
-            If Me.PivotTable Is Nothing Then Exit Sub
-            Dim MyMeasure As Olap.Data.PivotMeasure
-            MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
-            Dim MyDialog As DialogIconSetRules
-            MyDialog = New DialogIconSetRules(Me, Me.PivotTable, MyMeasure)
-
-            ' Formatting is applied again only when the rules dialog returns OK. The Finally
-            ' disposes the dialog on OK, on cancel or on an exception.
-            Try
-                With MyDialog
-                    If .ShowDialog(Me) = DialogResult.OK Then
-                        Me.PivotTable.DoThisOperation(PivotTableOperations.Format, MyMeasure)
-                    End If
-                End With
-            Finally
-                If Not MyDialog Is Nothing Then MyDialog.Dispose()
-            End Try
-
-
-        Catch e2 As Exception
-        End Try
-    End Sub
-
     Private Sub OnSelectedIconSets(ByVal MySender As System.Object, ByVal e As System.EventArgs)
         Try
             If MySender Is Nothing Then Exit Sub

@@ -53,6 +53,39 @@ Partial Public Class PowerPanels
     ''' <summary>
     ''' Shows the conditional formatting explorer.
     ''' </summary>
+    Private Sub OnIconSetsClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If MySender Is Nothing Then Exit Sub
+
+            'Proceed only if there is a currently selected PT Cell
+            If Not Me.PivotTable.HasSelectedPivotMeasure Then Exit Sub
+            If Me.PivotTable.SelectedObject Is Nothing Then Exit Sub
+            'Proceed only if the single cell is a measure
+            If Me.PivotTable.SelectedObject.GetType IsNot GetType(Olap.Data.PivotMeasure) Then Exit Sub
+            If Me.PivotTable Is Nothing Then Exit Sub
+            Dim MyMeasure As Olap.Data.PivotMeasure
+            MyMeasure = CType(Me.PivotTable.SelectedObject, Olap.Data.PivotMeasure)
+            Dim MyDialog As DialogIconSetRules
+            MyDialog = New DialogIconSetRules(Me, Me.PivotTable, MyMeasure)
+
+            ' Formatting is applied again only when the rules dialog returns OK. The Finally
+            ' disposes the dialog on OK, on cancel or on an exception.
+            Try
+                With MyDialog
+                    .ShowDialog(Me)
+                    If .DialogOk Then
+                        Me.PivotTable.DoThisOperation(PivotTableOperations.Format, MyMeasure)
+                    End If
+                End With
+            Finally
+                If Not MyDialog Is Nothing Then MyDialog.Dispose()
+            End Try
+
+
+        Catch e2 As Exception
+        End Try
+    End Sub
+
     Private Sub OnShowConditionalExplorer(ByVal MySender As Object, ByVal e As System.EventArgs)
         Me.ShowExplorer(Me.ConditionalExplorer)
         Me.ShowConditionalExceptions()

@@ -60,11 +60,11 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' None, Series and Set give the selected measure's cells the icon of their value's band in their column or in the
-    ''' whole set, or none; View shows the conditional explorer.
+    ''' whole set, or none; View opens the measure's icon set rules (DialogIconSetRules), as PowerWindow's did.
     ''' </summary>
     Private Sub OnSelectedIconSets(ByVal MySender As Object, ByVal e As EventArgs)
         If MySender Is Me.RBIconSetsView Then
-            Me.OnShowConditionalExplorer(MySender, e)
+            Me.OnIconSetsClick(MySender, e)
             Exit Sub
         End If
         Dim MyMeasure As PivotMeasure = Me.SelectedConditionalMeasure()

@@ -252,6 +252,17 @@ Namespace C1.Win.C1InputPanel
         Public Sub New()
             MyBase.New(New Label() With {.AutoSize = True, .TextAlign = ContentAlignment.MiddleLeft, .ImageAlign = ContentAlignment.MiddleLeft})
         End Sub
+        ''' <summary>Text shown after the label's text.</summary>
+        Public Property Suffix As String
+            Get
+                Return mSuffix
+            End Get
+            Set(value As String)
+                Control.Text = Control.Text.Substring(0, Control.Text.Length - If(mSuffix, "").Length) & value
+                mSuffix = value
+            End Set
+        End Property
+        Private mSuffix As String
         ''' <summary>An image shown left of the text.</summary>
         Public Property Image As Image
             Get
