@@ -11,6 +11,7 @@ Partial Public Class RSSource
       Dim MyServer As Cydalio.ReportingServices.ObjectModel.ReportServer
       Dim MyErrorInfo As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
       Dim MyNode As TreeNode
+      Dim MyFolder As Cydalio.ReportingServices.ObjectModel.Folder
 
       If MyParentNode Is Nothing OrElse MyParentNode.Tag Is Nothing Then Exit Sub
 
@@ -33,7 +34,10 @@ Partial Public Class RSSource
                MyItems = MyServer.CatalogItems
 
             Case MyParentNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Folder)
-               MyItems = CType(MyParentNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder).CatalogItems
+               ' Listed by the folder's path on its server: Folder.CatalogItems reads that path through its
+               ' obfuscated member a, which the server's listing does not set.
+               MyFolder = CType(MyParentNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder)
+               MyItems = MyFolder.Server.GetCatalogItemsByPath(MyFolder.CatalogItem.Path)
          End Select
 
          If MyItems Is Nothing Then Exit Sub

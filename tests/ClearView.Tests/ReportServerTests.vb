@@ -208,21 +208,22 @@ Public Class ReportServerTests
 
     <Fact>
     Public Sub ViewShowsTheReportOfTheServerInAPanelWithItsSharedDataSource()
-        File.WriteAllText(Path.Combine(mvarCatalog, "Cube.rds"),
+        File.WriteAllText(Path.Combine(mvarCatalog, "Sales", "Cube.rds"),
             "<RptDataSource Name=""Cube""><ConnectionProperties><Extension>OLEDB-MD</Extension><ConnectString>Data Source=SampleCube.xml</ConnectString></ConnectionProperties></RptDataSource>")
-        File.WriteAllText(Path.Combine(mvarCatalog, "Totals.rdl"),
+        File.WriteAllText(Path.Combine(mvarCatalog, "Sales", "Totals.rdl"),
             "<Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2003/10/reportdefinition""><DataSources><DataSource Name=""Cube"">" &
             "<DataSourceReference>Cube</DataSourceReference></DataSource></DataSources><DataSets><DataSet Name=""Totals""><Fields><Field Name=""Quantity""><DataField>[Measures].[Quantity]</DataField></Field></Fields>" &
             "<Query><DataSourceName>Cube</DataSourceName><CommandText>SELECT FROM [Sales]</CommandText></Query></DataSet></DataSets><Body><Height>1in</Height></Body><Width>1in</Width></Report>")
         RegisterAndConnect()
+        Node(mvarServerName, "Sales").Expand()
 
-        ClickMenu(Node(mvarServerName, "Totals"), "MenuViewReport")
+        ClickMenu(Node(mvarServerName, "Sales", "Totals"), "MenuViewReport")
         Wait()
         Dim MyViewer As Cydalio.Win.OLAP.Source.ReportViewerSource = FindAll(Of Cydalio.Win.OLAP.Source.ReportViewerSource)(CType(mvarWindow.CurrentDocument, Control)).Single()
         Assert.Equal("Totals", CType(mvarWindow.CurrentDocument, Control).Text)
         Assert.Equal(mvarUrl, MyViewer.ServerReport.ReportServerUrl.AbsoluteUri)
-        Assert.Equal("/Totals", MyViewer.ServerReport.ReportPath)
-        Assert.Contains("/Totals", FindAll(Of Label)(MyViewer).Single().Text)
+        Assert.Equal("/Sales/Totals", MyViewer.ServerReport.ReportPath)
+        Assert.Contains("/Sales/Totals", FindAll(Of Label)(MyViewer).Single().Text)
         Dim MyReport As OM.Report = CType(MyViewer.Tag, OM.Report)
         Assert.Equal("Data Source=SampleCube.xml", MyReport.ReportDataSources(0).ConnectionString)
         Assert.Equal("Totals", MyReport.ReportDataSets(0).Name)
