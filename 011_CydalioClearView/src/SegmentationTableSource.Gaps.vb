@@ -24,6 +24,9 @@ Partial Public Class SegmentationTableSource
             Case Cydalio.Common.Analysis.SegmentationEnum.Expected
                 Return MyCell.ExpectedType.ToString()
             Case Cydalio.Common.Analysis.SegmentationEnum.Found
+                ' The found segments are numbered (Segment1 to Segment10): read as A to J.
+                Dim MyNumber As Integer
+                If Integer.TryParse(MyCell.FoundType.ToString().Replace("Segment", ""), MyNumber) Then Return ChrW(AscW("A"c) + MyNumber - 1)
                 Return MyCell.FoundType.ToString()
         End Select
         Select Case MyCell.DefaultType

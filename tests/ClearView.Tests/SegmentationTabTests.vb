@@ -8,7 +8,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The Segmentation Analysis tab of a segmentation the window runs (Sales Amount by product category): its measure's
-''' button runs the segmentation into the segmentation explorer (the default table and the simulation page), and the
+''' button runs the segmentation into the segmentation explorer (the default table and the simulation page, whose split
+''' the members segmentation follows), and the
 ''' connect-to menus put its segments into separate sheets or into one dashboard.
 ''' </summary>
 Public Class SegmentationTabTests
@@ -47,6 +48,9 @@ Public Class SegmentationTabTests
         Dim MyTable As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableDefault
         Assert.Equal({"A Bikes 92100", "B Accessories 1821", "C Clothing 1250"}, Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) MyTable(r, 1) & " " & MyTable(r, 2) & " " & MyTable(r, 3)).ToArray())
         Assert.Equal(3, mvarWindow.SegmentationExplorer.SimulationSource.Segmentation.SegmentationCells.Count)
+        RibbonItem("RTBSegmentation3TypeMembers").PerformClick()
+        Dim MyMembers As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableExpected
+        Assert.Equal({"A", "B", "C"}, Enumerable.Range(1, MyMembers.Rows.Count - 1).Select(Function(r) CStr(MyMembers(r, 1))).ToArray())
 
         RibbonItem("RBSEGConnectToSheetsDefault").PerformClick()
         Assert.Equal({"A Segment", "B Segment", "C Segment"}, mvarWindow.CurrentDocument.CVReportSheets.Cast(Of Control)().Select(Function(s) s.Text).ToArray())
