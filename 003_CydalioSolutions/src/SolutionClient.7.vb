@@ -30,9 +30,9 @@ Partial Public Class SolutionClient
 
             If mvarSolutions.Count > 0 Then
                 For Each mySource In mvarSolutions
-                    ' Names are matched case-insensitively by upper-casing both sides with the
-                    ' current culture, and ToString is the same text that is written to the file.
-                    If mySource.ToString.ToUpper.Equals(MyDatSource.ToString.ToUpper) Then
+                    ' Locations are matched case-insensitively by upper-casing both sides with the
+                    ' current culture, and DisplayLocation is the same text that is written to the file.
+                    If mySource.DisplayLocation.ToUpper.Equals(MyDatSource.DisplayLocation.ToUpper) Then
                         mySolutionFound = True
                         Exit For
                     End If
@@ -66,7 +66,7 @@ Partial Public Class SolutionClient
                     If myInternalSource.IsValid Then
                         myElement = mvarDocument.CreateElement("Solution")
                         mvarSolutionsNode.AppendChild(myElement)
-                        myCDataSection = mvarDocument.CreateCDataSection(myInternalSource.ToString)
+                        myCDataSection = mvarDocument.CreateCDataSection(myInternalSource.DisplayLocation)
                         myElement.AppendChild(myCDataSection)
                     End If
 

@@ -262,6 +262,7 @@ Partial Public Class PowerPanels
         ' lists.
         Me.PrepareNavigationPages()
         Me.InitialiseStartPage()
+        Me.InitializeRecentDocumentList()
 
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
         Me.PrepareLicenceMenus()

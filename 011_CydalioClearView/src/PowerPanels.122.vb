@@ -101,6 +101,29 @@ Partial Public Class PowerPanels
     End Sub
 #End Region
 #Region "Form Load/Closing"
+    Private Sub OnRunStartupObjects()
+        Try
+            If Me.DCStartPage IsNot Nothing Then
+                ' A start page that is not a DockStartPage makes this cast throw, and all startup
+                ' objects are then skipped.
+                Dim MyObjects As List(Of Solutions.SolutionFile) = CType(Me.DCStartPage, DockStartPage).GetStartupObjects
+                If Not (MyObjects Is Nothing) AndAlso MyObjects.Count > 0 Then
+                    Dim mySolutionFile As Solutions.SolutionFile
+                    For Each mySolutionFile In MyObjects
+                        Dim MyIsSourceFile As Boolean = mySolutionFile.CanOpen
+                        If MyIsSourceFile Then
+                            ' Files already open are not executed again, so startup does not
+                            ' duplicate a window.
+                            If Not IsSolutionFileOpened(mySolutionFile) Then
+                                Me.SolutionSource.Execute(mySolutionFile)
+                            End If
+                        End If
+                    Next
+                End If
+            End If
+        Catch ex As System.Exception
+        End Try
+    End Sub
 #End Region
 #Region "Form Shown/Closing"
     Private Sub OnMeShown(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -112,6 +135,7 @@ Partial Public Class PowerPanels
             Me.OnMeLoadingPerspectives()
             Me.OnSuitePanelOptions()
             Me.PerformLogout(True)
+            Me.OnRunStartupObjects()
 
             ' Command-line files are opened only after logout, and only outside startup mode.
             MyLogOut = Me.mvarCmdArgs IsNot Nothing AndAlso Me.mvarCmdArgs.Length > 0

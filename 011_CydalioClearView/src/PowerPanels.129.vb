@@ -184,8 +184,8 @@ Partial Public Class PowerPanels
                     End If
                     MyFoundSolution = Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing
                     If MyFoundSolution Then
-                        ' Files are matched by folder (Location), not by file name.
-                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.Location = MySolutionFile.Location
+                        ' Files are matched by their full path (a report beside it in its folder is another file).
+                        MyFoundSolution = CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.FullName = MySolutionFile.FullName
                         If MyFoundSolution Then
                             ' Selecting the matching tab is a side effect: a True result leaves
                             ' that document active in the tab control.
@@ -202,7 +202,7 @@ Partial Public Class PowerPanels
     End Function
 
     ''' <summary>
-    ''' Removes only the first tab whose solution file has the same folder (Location); other matches stay
+    ''' Removes only the first tab whose solution file has the same full path; other matches stay
     ''' open.
     ''' </summary>
     Friend Sub OnCloseDocument(ByRef MySolutionFile As SolutionFile) Implements ISolutionClientObjects.OnCloseDocument
@@ -212,7 +212,7 @@ Partial Public Class PowerPanels
             If Not DockingTabFill.SelectedTab Is Nothing Then
                 For Each MyTabPage In DockingTabFill.TabPages
                     If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.GetType Is GetType(SolutionFile) Then
-                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile).Location = MySolutionFile.Location Then
+                        If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile).FullName = MySolutionFile.FullName Then
                             MyFoundDocument = True
                             Exit For
                         End If

@@ -96,6 +96,8 @@ Partial Public Class SolutionSource
     ''' </summary>
     Friend Sub FindSolutionFileNode(ByVal MySource As String, Optional ByVal MyNodes As TreeNodeCollection = Nothing)
         If MySource Is Nothing Then Exit Sub
+        ' A search from the top starts afresh; the file found is also the tree's selected node, which its callers read.
+        If MyNodes Is Nothing Then mvarFindNode = Nothing
 
         If mvarFindNode IsNot Nothing Then
             Exit Sub
@@ -135,6 +137,7 @@ Partial Public Class SolutionSource
 
                         If MySource.ToLower.StartsWith(MySolutionFile.ToLower) Then
                             mvarFindNode = MyNode
+                            Me.SelectedNode = MyNode
                         End If
                 End Select
             End If
@@ -166,6 +169,29 @@ Partial Public Class SolutionSource
 
             MySolutionNode.Nodes.Add(MyNode)
         End If
+    End Sub
+
+    Private Sub AddDataSources(MySolution As Solution, MySolutionNode As TreeNode)
+        ' A solution with no data source folder gets no "Data sources" node.
+        If MySolution.DataSourceClient Is Nothing Then Exit Sub
+
+        Dim MyNodes As DataSources = MySolution.DataSourceClient.DataSources
+        Dim MyNode As TreeNode = New TreeNode("Data sources")
+        MyNode.ImageIndex = 9
+        MyNode.SelectedImageIndex = 9
+
+        MyNode.Tag = MySolution.DataSourceClient
+
+        MySolutionNode.Nodes.Add(MyNode)
+
+        ' Data sources are added at once, unlike report folders, which load on first expand.
+        For Each MyDataSource As DataSource In MyNodes
+            Dim MySubNode As TreeNode = MyNode.Nodes.Add(MyDataSource.DisplayName)
+            MySubNode.ImageIndex = 6
+            MySubNode.SelectedImageIndex = 6
+
+            MySubNode.Tag = MyDataSource
+        Next
     End Sub
 #End Region
 

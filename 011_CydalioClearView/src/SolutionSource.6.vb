@@ -242,7 +242,7 @@ Partial Public Class SolutionSource
                         , "SolutionClient", "SolutionClient " & vbCrLf & "Function: RegisterSolution()")
                 End If
 
-                MessageBox.Show(Me, SolutionFolderError.ToString(), "Error registering solution", MessageBoxButtons.OK _
+                MessageBox.Show(Me, SolutionFolderError.Description, "Error registering solution", MessageBoxButtons.OK _
                     , MessageBoxIcon.Hand)
                 Return
             End If
@@ -255,7 +255,7 @@ Partial Public Class SolutionSource
                 , ErrorSeverityEnum.Severe, 65535, "Solution is not valid." _
                 , "SolutionClient", "SolutionClient " & vbCrLf & "Function: RegisterSolution()")
 
-            MessageBox.Show(Me, SolutionFolderError.ToString(), "Error registering solution", MessageBoxButtons.OK _
+            MessageBox.Show(Me, SolutionFolderError.Description, "Error registering solution", MessageBoxButtons.OK _
                 , MessageBoxIcon.Exclamation)
             Return
         End If

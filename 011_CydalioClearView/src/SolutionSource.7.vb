@@ -74,11 +74,11 @@ Partial Public Class SolutionSource
                 If (isEmpty = True) Then
                     errorInfo = New ApplicationError(ErrorTypeEnum.Application, ErrorSeverityEnum.Critical, 65535, "Solution is not valid.", "SolutionClient", "SolutionClient " & Chr(13) & Chr(10) & "Function: RegisterSolution()")
                 End If
-                MessageBox.Show(Me, errorInfo.ToString, "Error registering solution", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(Me, errorInfo.Description, "Error registering solution", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
-            Me.Refresh()
+            Me.InitialiseSolutions()
         End If
     End Sub
 
@@ -140,11 +140,11 @@ Partial Public Class SolutionSource
             If (isEmpty = True) Then
                 errorInfo = New ApplicationError(ErrorTypeEnum.Application, ErrorSeverityEnum.Critical, 65535, "Solution is not valid.", "SolutionClient", "SolutionClient " & Chr(13) & Chr(10) & "Function: UnRegisterSolution()")
             End If
-            MessageBox.Show(Me, errorInfo.ToString, "Error removing solution", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, errorInfo.Description, "Error removing solution", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
 
-        Me.Refresh()
+        Me.InitialiseSolutions()
     End Sub
 
     ''' <summary>

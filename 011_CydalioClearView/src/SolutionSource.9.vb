@@ -43,7 +43,7 @@ Partial Public Class SolutionSource
 
                 Dim dataSourceClient As DataSourceClient = CType(mnuItem.Tag, DataSourceClient)
 
-                If CType(Me.SolutionClient, ISolutionClientObjects).IsDocumentsOpened(True) Then
+                If CType(Me.Caller, ISolutionClientObjects).IsDocumentsOpened(True) Then
                     MessageBox.Show("All opened documents should be closed before refreshing.", _
                                     "Refresh", _
                                     MessageBoxButtons.OK, _
@@ -63,7 +63,7 @@ Partial Public Class SolutionSource
 
                 ' Checked before Refresh, so the folder is left untouched while any document
                 ' is open.
-                If CType(Me.SolutionClient, ISolutionClientObjects).IsDocumentsOpened(True) Then
+                If CType(Me.Caller, ISolutionClientObjects).IsDocumentsOpened(True) Then
                     MessageBox.Show("All opened documents should be closed before refreshing.", _
                                     "Refresh", _
                                     MessageBoxButtons.OK, _
@@ -254,7 +254,7 @@ Partial Public Class SolutionSource
                 ' When the report is open the prompt gains two lines, for example "'Sales'
                 ' will be deleted permanently.", then "The report 'Sales' will be closed.",
                 ' then "Do you want to continue?".
-                If CType(Me.SolutionClient, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
+                If CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
                     msg = msg & vbCrLf
                     msg = msg & "The report '" & reportFile.Name & "' will be closed."
                     msg = msg & vbCrLf
@@ -271,8 +271,8 @@ Partial Public Class SolutionSource
 
                     ' Asked again after confirmation, and the document is closed before its
                     ' file is removed.
-                    If CType(Me.SolutionClient, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
-                        CType(Me.SolutionClient, ISolutionClientObjects).OnCloseDocument(reportFile)
+                    If CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(reportFile) Then
+                        CType(Me.Caller, ISolutionClientObjects).OnCloseDocument(reportFile)
                     End If
 
                     solutionFolder2 = CType(reportFile.SolutionFolder, SolutionFolder)

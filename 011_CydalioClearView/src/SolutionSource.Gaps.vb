@@ -23,10 +23,15 @@ Partial Public Class SolutionSource
         If mvarCaller IsNot Nothing Then Me.ImageList = mvarCaller.ImageList16
     End Sub
     ''' <summary>
-    ''' Fills an expanding node's children with its folders and files, as FindTreeNode fills a node
-    ''' it opens (AddFolders reads a solution's or a folder's sub-folders).
+    ''' Fills an expanding node's children: a solution's with its Reports root folder and its data sources
+    ''' node (AddReports, AddDataSources), a folder's with its folders and files, as FindTreeNode fills a node it opens.
     ''' </summary>
     Private Sub LoadChildNodes(ByVal MyNode As TreeNode)
+        If TypeOf MyNode.Tag Is Solution Then
+            AddReports(CType(MyNode.Tag, Solution), MyNode)
+            AddDataSources(CType(MyNode.Tag, Solution), MyNode)
+            Exit Sub
+        End If
         AddFolders(MyNode)
         AddFiles(MyNode)
     End Sub

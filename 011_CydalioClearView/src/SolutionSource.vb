@@ -124,6 +124,8 @@ Partial Public Class SolutionSource
         ' Clearing first means a repeat call rebuilds the tree instead of adding duplicate
         ' nodes.
         Nodes.Clear()
+        ' The splash screen's thread runs its own message loop meanwhile: nodes expanded here are laid out at EndUpdate, not scrolled one by one.
+        Me.BeginUpdate()
 
         If Not mvarSolutionClient.Solutions Is Nothing Then
             Dim myEnum As System.Collections.Generic.List(Of Solution).Enumerator
@@ -159,5 +161,6 @@ Partial Public Class SolutionSource
 
         End If
 
+        Me.EndUpdate()
     End Sub
 End Class

@@ -1,0 +1,233 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports Cydalio.Olap.Data
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' The Solutions explorer as a new user uses it, through the window's own menus: a solution opened or made there shows
+''' its Reports folder (subfolders, report files) and its data sources, its menus act on the files on disk, a start with
+''' a subfolder in Reports does not hang, and the recent documents list reopens a report.
+''' </summary>
+Public Class SolutionsExplorerTests
+    Inherits SampleWindowTests
+
+    Private ReadOnly mvarFolder As String = Path.Combine(Path.GetTempPath(), "Explorer" & Guid.NewGuid.ToString("N"))
+    Private Const All As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+
+    ''' <summary>Answers the next form the test matches once it shows (a dialog or message box the click opens).</summary>
+    Private Shared Sub WhenShown(ByVal MyMatch As Func(Of Form, Boolean), ByVal MyAnswer As Action(Of Form))
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso MyMatch(f))
+                                     If MyForm Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     MyAnswer(MyForm)
+                                 End Sub
+        MyTimer.Start()
+    End Sub
+
+    Private Shared Sub AnswerMessage(ByVal MyButton As String)
+        WhenShown(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f) f.Controls.OfType(Of Button)().Single(Function(b) b.Text = MyButton).PerformClick())
+    End Sub
+
+    Private Shared Sub AnswerDialog(Of T As Form)(ByVal MyText As String, ByVal MyValue As String)
+        WhenShown(Function(f) TypeOf f Is T, Sub(f)
+                                                 FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(f).Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(i) i.Name = MyText).Text = MyValue
+                                                 FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(f).Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                             End Sub)
+    End Sub
+
+    ''' <summary>The application menu's button of that name (New and Open menus, recent documents).</summary>
+    Private Function AppMenuItem(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonItem
+        Dim MyMenu As C1.Win.C1Ribbon.RibbonApplicationMenu = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().ApplicationMenu
+        Return MyMenu.LeftPaneItems.OfType(Of C1.Win.C1Ribbon.RibbonMenu)().SelectMany(Function(m) m.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)()).Single(Function(i) i.Name = MyName)
+    End Function
+
+    ''' <summary>The tree's node at that path of texts, opened on the way as a click on its plus sign opens it.</summary>
+    Private Function Node(ByVal ParamArray MyPath As String()) As TreeNode
+        Dim MyNodes As TreeNodeCollection = mvarWindow.SolutionSource.Nodes
+        Dim MyNode As TreeNode = Nothing
+        For Each MyText As String In MyPath
+            MyNode = MyNodes.Cast(Of TreeNode)().Single(Function(n) n.Text = MyText)
+            MyNode.Expand()
+            MyNodes = MyNode.Nodes
+        Next
+        Return MyNode
+    End Function
+
+    Private Shared Function Texts(ByVal MyNode As TreeNode) As String()
+        Return MyNode.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+    End Function
+
+    ''' <summary>Right-clicks the node and clicks the item at that path of its context menu.</summary>
+    Private Sub ClickMenu(ByVal MyNode As TreeNode, ByVal ParamArray MyPath As String())
+        Dim MyTree As SolutionSource = mvarWindow.SolutionSource
+        GetType(TreeView).GetMethod("OnNodeMouseClick", All).Invoke(MyTree, {New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Right, 1, MyNode.Bounds.X + 2, MyNode.Bounds.Y + 2)})
+        Dim MyMenu As ContextMenuStrip = CType(GetType(SolutionSource).GetField("PopupMenu", All).GetValue(MyTree), ContextMenuStrip)
+        Dim MyItems As ToolStripItemCollection = MyMenu.Items
+        Dim MyItem As ToolStripMenuItem = Nothing
+        For Each MyText As String In MyPath
+            MyItem = MyItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = MyText)
+            MyItems = MyItem.DropDownItems
+        Next
+        MyMenu.Close()
+        MyItem.PerformClick()
+    End Sub
+
+    ''' <summary>Types the label of the node the Rename menu put in edit mode and ends the edit.</summary>
+    Private Sub TypeLabel(ByVal MyNode As TreeNode, ByVal MyText As String)
+        Assert.True(MyNode.IsEditing)
+        CType(GetType(TreeView).GetField("edit_text_box", All).GetValue(mvarWindow.SolutionSource), TextBox).Text = MyText
+        MyNode.EndEdit(False)
+    End Sub
+
+    ''' <summary>
+    ''' A solution made elsewhere as New Solution makes it, with a data source on the sample cube and a report on it
+    ''' saved by the window into a subfolder of Reports (its tab then closed), opened through the application menu's Open Solution.
+    ''' </summary>
+    Private Sub OpenSolution()
+        Dim MySolution As Solution = Solution.CreateInstance(New SolutionClient(), mvarFolder, True)
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MySource As New DataSource(MySolution.DataSourceClient, "Sales", "SampleCube.xml", "Sales Sample", "Sales", DataSourceType.DS_MISCROSOFT_ANALYSIS_SERVER)
+        Assert.Empty(MySolution.DataSourceClient.DataSources)
+        Assert.True(MySolution.DataSourceClient.RegisterDatasource(MySource, MyError))
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Dim MySub As String = Path.Combine(mvarFolder, "Reports", "Sub")
+        Directory.CreateDirectory(MySub)
+        Dim MyFile As SolutionFile = New SolutionFolder(MySolution, MySolution.Reports, MySub).GetQueryFile(Path.Combine(MySub, "Saved.Cydalio"))
+        mvarWindow.CurrentDocument.Save(MyFile)
+        Tabs().TabPages.Remove(Tabs().SelectedTab)
+
+        AnswerDialog(Of DialogOpenSolution)("txtLocation", mvarFolder)
+        AppMenuItem("RBOpenSolution").PerformClick()
+    End Sub
+
+    Private Function Tabs() As C1.Win.C1Command.C1DockingTab
+        Return FindAll(Of C1.Win.C1Command.C1DockingTab)(mvarWindow).Single(Function(t) t.Name = "DockingTabFill")
+    End Function
+
+    Private Sub Unregister(ByVal MyFolder As String)
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MySolution As Solution = mvarWindow.SolutionClient.Solutions.Item(MyFolder)
+        If MySolution IsNot Nothing Then mvarWindow.SolutionClient.UnRegisterSolution(MySolution, MyError)
+        If Directory.Exists(MyFolder) Then Directory.Delete(MyFolder, True)
+    End Sub
+
+    <Fact>
+    Public Sub AnOpenedSolutionShowsItsReportsAndDataSourcesAlsoAtTheNextStart()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            Assert.Equal({"Reports", "Data sources"}, Texts(Node(MyName)))
+            Assert.Equal({"Saved"}, Texts(Node(MyName, "Reports", "Sub")))
+            Assert.Equal({"Sales"}, Texts(Node(MyName, "Data sources")))
+
+            ' A start with a subfolder in Reports while the splash screen's thread runs (it hung in the tree's ExpandAll).
+            Using MyNext As PowerPanels = PowerPanels.CreateInstance(New String() {}, Cydalio.Common.Constants.LicenseEnum.ClearView_Professional)
+                Dim MyNode As TreeNode = MyNext.SolutionSource.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = MyName)
+                MyNode.Expand()
+                Assert.Equal({"Reports", "Data sources"}, Texts(MyNode))
+            End Using
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewAndRemoveSolutionShowAtOnce()
+        Dim MyConfig As String = Path.Combine(mvarWindow.SolutionClient.RootFolder, "Solutions.Cydalio")
+        Try
+            WhenShown(Function(f) TypeOf f.GetType.GetField("owner", All)?.GetValue(f) Is FolderBrowserDialog,
+                      Sub(f)
+                          Dim MyDialog As FolderBrowserDialog = CType(f.GetType.GetField("owner", All).GetValue(f), FolderBrowserDialog)
+                          MyDialog.SelectedPath = mvarFolder
+                          f.Controls.OfType(Of Button)().Single(Function(b) b.Text = "OK").PerformClick()
+                      End Sub)
+            AppMenuItem("RBNewSolution").PerformClick()
+            Assert.Equal({"Reports", "Data sources"}, Texts(Node(Path.GetFileName(mvarFolder))))
+
+            AnswerMessage("Yes")
+            ClickMenu(Node(Path.GetFileName(mvarFolder)), "Remove Solution")
+            Assert.DoesNotContain(Path.GetFileName(mvarFolder), mvarWindow.SolutionSource.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+            ' The workspace file keeps the other solutions' locations (it wrote the type name in their place).
+            Assert.DoesNotContain(mvarFolder, File.ReadAllText(MyConfig))
+            Assert.Contains(mvarWindow.SolutionClient.Solutions(0).DisplayLocation, File.ReadAllText(MyConfig))
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheReportsFolderMenusActOnTheFilesOnDisk()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            Dim MyReports As String = Path.Combine(mvarFolder, "Reports")
+
+            AnswerDialog(Of DialogFolder)("txtName", "Made")
+            ClickMenu(Node(MyName, "Reports"), "New", "New Folder...")
+            Assert.True(Directory.Exists(Path.Combine(MyReports, "Made")))
+            Assert.Contains("Made", Texts(Node(MyName, "Reports")))
+
+            ClickMenu(Node(MyName, "Reports", "Sub"), "Rename")
+            AnswerMessage("OK")
+            TypeLabel(Node(MyName, "Reports", "Sub"), " ")
+            Assert.True(Directory.Exists(Path.Combine(MyReports, "Sub")))
+            TypeLabel(Node(MyName, "Reports", "Sub"), "Renamed")
+            Assert.True(File.Exists(Path.Combine(MyReports, "Renamed", "Saved.Cydalio")))
+
+            ClickMenu(Node(MyName, "Reports", "Renamed", "Saved"), "Copy")
+            ClickMenu(Node(MyName, "Reports", "Made"), "Paste")
+            Assert.True(File.Exists(Path.Combine(MyReports, "Made", "Saved.Cydalio")))
+            Assert.Equal({"Saved"}, Texts(Node(MyName, "Reports", "Made")))
+
+            AnswerMessage("Yes")
+            ClickMenu(Node(MyName, "Reports", "Made", "Saved"), "Delete")
+            Assert.False(File.Exists(Path.Combine(MyReports, "Made", "Saved.Cydalio")))
+            Assert.Empty(Texts(Node(MyName, "Reports", "Made")))
+
+            Directory.CreateDirectory(Path.Combine(MyReports, "OnDisk"))
+            ClickMenu(Node(MyName, "Reports"), "Refresh")
+            Assert.Contains("OnDisk", Texts(Node(MyName, "Reports")))
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AReportExecutesInTheWindowOrANewOneAndTheRecentListReopensIt()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            Dim MyTabs As C1.Win.C1Command.C1DockingTab = Tabs()
+            ClickMenu(Node(MyName, "Reports", "Sub", "Saved"), "Copy")
+            ClickMenu(Node(MyName, "Reports"), "Paste")
+            ClickMenu(Node(MyName, "Reports", "Saved"), "Execute (New Window )")
+            Assert.Single(Application.OpenForms.OfType(Of PowerWindow)().Where(Function(w) w.Visible AndAlso w.Text = "Saved"))
+
+            ClickMenu(Node(MyName, "Reports", "Saved"), "Execute")
+            Wait()
+            Dim MyPath As String = Path.Combine(mvarFolder, "Reports", "Saved.Cydalio")
+            Assert.Equal(MyPath, mvarWindow.CurrentDocument.SolutionFile.FullName.Replace("\", "/"))
+
+            ' The application menu lists the report; once its tab is closed, a click opens it again.
+            Dim MyRecent As C1.Win.C1Ribbon.RibbonItem = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().ApplicationMenu.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.ToolTip IsNot Nothing AndAlso i.ToolTip.Replace("\", "/") = MyPath)
+            MyTabs.TabPages.Remove(MyTabs.SelectedTab)
+            Dim MyCount As Integer = MyTabs.TabPages.Count
+            MyRecent.PerformClick()
+            Assert.Equal(MyCount + 1, MyTabs.TabPages.Count)
+            Assert.Equal(MyPath, mvarWindow.CurrentDocument.SolutionFile.FullName.Replace("\", "/"))
+        Finally
+            For Each MyWindow As PowerWindow In Application.OpenForms.OfType(Of PowerWindow)().ToList()
+                MyWindow.Dispose()
+            Next
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
+End Class
