@@ -230,4 +230,27 @@ Public Class SolutionsExplorerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AStartUpReportOpensAtTheNextStart()
+        Dim MyPage As String = mvarWindow.SolutionClient.StartPageInnerXML
+        Try
+            OpenSolution()
+            Dim MyFile As SolutionFile = CType(Node(Path.GetFileName(mvarFolder), "Reports", "Sub", "Saved").Tag, SolutionFile)
+            ' The report dropped on the start page's start-up level, as its explorer hands a drop on.
+            Dim MyStartPage As DockStartPage = FindAll(Of DockStartPage)(mvarWindow).Single()
+            Dim MyLevel As Cydalio.Win.Controls.StartPageLevel = CType(GetType(DockStartPage).GetProperty("SPLStartUp", All).GetValue(MyStartPage), Cydalio.Win.Controls.StartPageLevel)
+            GetType(DockStartPage).GetMethod("InvokeNodePropertyChanged", All).Invoke(MyStartPage, {MyLevel.StartPageNodes(0), Cydalio.Win.Controls.StartPage.PropertyEnum.Value, MyFile})
+
+            Using MyNext As PowerPanels = PowerPanels.CreateInstance(New String() {}, Cydalio.Common.Constants.LicenseEnum.ClearView_Professional)
+                MyNext.Show()
+                Wait()
+                Assert.Contains("Saved", FindAll(Of C1.Win.C1Command.C1DockingTab)(MyNext).Single(Function(t) t.Name = "DockingTabFill").TabPages.Cast(Of TabPage)().Select(Function(t) t.Text))
+                MyNext.Hide()
+            End Using
+        Finally
+            mvarWindow.SolutionClient.AddStartPage(MyPage)
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
 End Class
