@@ -157,6 +157,17 @@ Public Class CVPrintDocument
         ' generation take effect.
         Me.mvarCVPageSettings = MyCVPageSettings
 
+        ' The pages take the settings' paper, orientation and margins (hundredths of an inch).
+        With Me.PageLayouts.Default.PageSettings
+            .Width = New Unit(MyCVPageSettings.PaperSize.Width / 100.0, UnitTypeEnum.Inch)
+            .Height = New Unit(MyCVPageSettings.PaperSize.Height / 100.0, UnitTypeEnum.Inch)
+            .Landscape = MyCVPageSettings.Landscape
+            .LeftMargin = New Unit(MyCVPageSettings.Margins.Left / 100.0, UnitTypeEnum.Inch)
+            .RightMargin = New Unit(MyCVPageSettings.Margins.Right / 100.0, UnitTypeEnum.Inch)
+            .TopMargin = New Unit(MyCVPageSettings.Margins.Top / 100.0, UnitTypeEnum.Inch)
+            .BottomMargin = New Unit(MyCVPageSettings.Margins.Bottom / 100.0, UnitTypeEnum.Inch)
+        End With
+
     End Sub
 
 #End Region

@@ -271,6 +271,7 @@ Partial Public Class PowerPanels
         Me.PrepareLowAreaMenus()
         Me.PrepareHighAreaMenus()
         Me.PrepareDistibutionMenus(False)
+        Me.PreparePageLayoutMenus()
         Me.PrepareBorderStyles()
         Me.PreparePivotTableStyleMenus()
         Me.PrepareInsertFunctionMenus()

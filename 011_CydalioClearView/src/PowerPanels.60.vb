@@ -159,7 +159,8 @@ Partial Public Class PowerPanels
     End Function
 
     Private Sub OnMenuPrint(ByVal MySender As Object, ByVal e As System.EventArgs)
-        ' The panel is printed before the print actions are shown.
+        ' The panel is printed, with the page layout the ribbon shows, before the print actions are shown.
+        Me.PagesetOK()
         Print()
         ShowPrintActions()
     End Sub

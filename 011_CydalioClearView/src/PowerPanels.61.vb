@@ -18,11 +18,11 @@ Partial Public Class PowerPanels
     ''' failure shows the user nothing.
     ''' </summary>
     Private Sub Print()
-        If ActiveControl Is Nothing Then Exit Sub
+        If Me.CurrentDocument Is Nothing Then Exit Sub
         Try
-            ' TryCast gives Nothing for any other control type; the next line then throws, and the
+            ' TryCast gives Nothing for any other document type; the next line then throws, and the
             ' outer Catch ends the method without printing.
-            Dim mReport As DockMultiReport = TryCast(ActiveControl, DockMultiReport)
+            Dim mReport As DockMultiReport = TryCast(Me.CurrentDocument, DockMultiReport)
             If mReport.CVReportSheets.Count = 0 Then Exit Sub
 
             ' This counting pass only picks the branch below. Its filter must stay identical to

@@ -21,8 +21,8 @@ Partial Public Class PowerPanels
     SetCursor(Cursors.WaitCursor)
     SetPanelProgress("Initialising Pagelayout menus...", True)
 
-    If rmnPaperSize.Items.Count = 0 Then
-      rmnPaperSize.Items.Clear()
+    If RMPaperSize.Items.Count = 0 Then
+      RMPaperSize.Items.Clear()
     End If
 
     ' #Region "Populate Margins"
@@ -267,14 +267,14 @@ Partial Public Class PowerPanels
     Try
       ' The list is refreshed before it is counted. If it is empty, no paper-size group is added
       ' at all.
-      Me.CVPageSettings.PopulatePaperSizeList()
-      If Me.CVPageSettings.PaperSizes.Count > 0 Then
+      Me.CVPageSettings.Intialise()
+      If Me.CVPageSettings.CVPaperSizes.Count > 0 Then
         ' All paper-size buttons go into one toggle group, so the choice behaves as a single
         ' selection.
         Dim btnGroup As New C1.Win.C1Ribbon.RibbonToggleGroup
-        For Each objPaperSize In Me.CVPageSettings.PaperSizes
+        For Each objPaperSize In Me.CVPageSettings.CVPaperSizes
           btnPaperSize = New C1.Win.C1Ribbon.RibbonToggleButton
-          btnPaperSize.Text = objPaperSize.Description
+          btnPaperSize.Text = objPaperSize.ToString()
           ' The CVPaperSize object itself is kept on the button rather than just its
           ' description.
           btnPaperSize.Tag = objPaperSize
@@ -288,7 +288,7 @@ Partial Public Class PowerPanels
           End If
           btnGroup.Items.Add(btnPaperSize)
         Next
-        rmnPaperSize.Items.Add(btnGroup)
+        RMPaperSize.Items.Add(btnGroup)
       End If
 
       'set the margins according to paper size

@@ -66,7 +66,7 @@ Partial Public Class PowerPanels
         Me.CVPageSettings.PaperSize = DirectCast(MyButton.Tag, CVPaperSize).PaperSize
     End Sub
 
-    Private Sub OnRBOrientation(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRBOrientation(ByVal MySender As Object, ByVal e As System.EventArgs) Handles RBPortrait.Click, RBLandscape.Click
         If MySender Is Nothing Then Exit Sub
         Dim MyIsLandscape As Boolean = True
         ' Always True, so this only tests which button raised the event. Any other sender leaves

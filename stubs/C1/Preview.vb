@@ -614,8 +614,8 @@ Namespace C1.C1Preview
 
         Protected Overrides Sub OnBeginPrint(e As PrintEventArgs)
             MyBase.OnBeginPrint(e)
+            If mPageSlices.Count = 0 Then Generate()
             DefaultPageSettings.Landscape = PageLayouts.Default.PageSettings.Landscape
-            If mPageSlices.Count = 0 Then Paginate()
             mPrintIndex = 0
         End Sub
 
@@ -662,7 +662,8 @@ Namespace C1.C1Preview
 
         ''' <summary>The pages as pictures at 96 dpi, drawn without a printer (the preview shows these).</summary>
         Friend Function PageImages() As List(Of Image)
-            If mPageSlices.Count = 0 Then Paginate()
+            ' a document never generated (built, not started) is generated when it is first shown or printed
+            If mPageSlices.Count = 0 Then Generate()
             Dim list As New List(Of Image)
             For i = 0 To mPageSlices.Count - 1
                 Dim s = LayoutFor(i).PageSettings
