@@ -36,32 +36,50 @@ Public Class SegmentationDesignerTests
         Return FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = "ButtonOK")
     End Function
 
-    <Fact>
-    Public Sub TheDesignersAddToMenusMakeTheSegmentationTheWindowRuns()
-        Dim MySource As DataSource = SampleSource()
-        Dim MyOkStates As New List(Of Boolean)
+    ''' <summary>Opens the designer as a data source's New Segmentation Analysis does, runs MyWork in it, and gives the segments the window runs.</summary>
+    Private Function Design(ByVal MyWork As Action(Of PowerSegmentation)) As String()
         Dim MyTimer As New Timer() With {.Interval = 50}
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As PowerSegmentation = Application.OpenForms.OfType(Of PowerSegmentation)().FirstOrDefault()
                                      If MyDialog Is Nothing Then Exit Sub
                                      MyTimer.Stop()
-                                     AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
-                                     MyOkStates.Add(ButtonOK(MyDialog).Enabled)
-                                     AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
-                                     MyOkStates.Add(ButtonOK(MyDialog).Enabled)
+                                     MyWork(MyDialog)
                                      ButtonOK(MyDialog).PerformClick()
                                  End Sub
         MyTimer.Start()
         mvarWindow.Show()
-
-        GetType(SolutionSource).GetMethod("CreateSegmentationAnalysis", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(DataSource)}, Nothing).Invoke(mvarWindow.SolutionSource, {MySource})
+        GetType(SolutionSource).GetMethod("CreateSegmentationAnalysis", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(DataSource)}, Nothing).Invoke(mvarWindow.SolutionSource, {SampleSource()})
         MyTimer.Dispose()
         Wait()
-
-        Assert.Equal({False, True}, MyOkStates.ToArray())
         Dim MySegmentation As New Cydalio.Olap.Data.Segmentation(New Cydalio.Olap.Data.PivotMeasure())
         mvarWindow.SegmentationControl.RunSegmentation(MySegmentation)
-        Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption & "=" & c.Value).ToArray())
+        Return MySegmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption & "=" & c.Value).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TheDesignersAddToMenusMakeTheSegmentationTheWindowRuns()
+        Dim MyOkStates As New List(Of Boolean)
+        Dim MySegments As String() = Design(Sub(MyDialog)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
+                                                MyOkStates.Add(ButtonOK(MyDialog).Enabled)
+                                                AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
+                                                MyOkStates.Add(ButtonOK(MyDialog).Enabled)
+                                            End Sub)
+
+        Assert.Equal({False, True}, MyOkStates.ToArray())
+        Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegments)
+    End Sub
+
+    ''' <summary>A member added to the filter list slices the segmentation: the categories' sales of 2024 only.</summary>
+    <Fact>
+    Public Sub AFilterMemberSlicesTheSegmentation()
+        Dim MySegments As String() = Design(Sub(MyDialog)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "2024", Function(s) s.MenuAddToFilter)
+                                                AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
+                                            End Sub)
+
+        Assert.Equal({"Bikes=39300", "Clothing=1000", "Accessories=912"}, MySegments)
     End Sub
 
 End Class

@@ -316,7 +316,7 @@ Public Class SAData
             ' The WHERE text is added after FROM, and WhereClause is set only when the parser
             ' returns a non-empty slicer.
             If Me.FilterData.Count > 0 Then
-                myPivotParser = Cydalio.OlapParser.Parser.CreateInstance(Cydalio.Olap.Data.PivotAxisIndex.Segmentation, Me.FilterData, False)
+                myPivotParser = Cydalio.OlapParser.Parser.CreateInstance(Cydalio.Olap.Data.PivotAxisIndex.Segmentation, Me.FilterData, True)
                 myPivotParser.PrepareWhereMdx(True)
                 myWhereMdx = myPivotParser.SelectMdx
                 myWithMdx = myPivotParser.WithMdx
