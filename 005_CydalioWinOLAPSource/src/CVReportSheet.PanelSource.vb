@@ -7,7 +7,7 @@ Imports Cydalio.Win.Controls
 ''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData or a report file's panel holding a
 ''' segmentation query (a segmentation), RSData or a report file's panel holding a
 ''' rank query (a rank trend table), SQLData, DAXData or a report file's panel holding a SQL or DAX
-''' query (a SQL or DAX table), a report server's report (a report viewer) or a URL action (a web browser on its address). Each panel gets that query, made by the factory the Insert members
+''' query (a SQL or DAX table), a report server's report (a report viewer), a URL action (a web browser on its address) or, for a KPI viewer panel, its data source (the cube's KPIs). Each panel gets that query, made by the factory the Insert members
 ''' use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
 ''' did this work over another object model and are left out.
 ''' </summary>
@@ -63,6 +63,12 @@ Partial Public MustInherit Class CVReportSheet
                 Dim MyDAXData As DAXData = CType(MyData, DAXData)
                 If MyDAXData.DataSource IsNot Nothing Then MyDataSource = MyDAXData.DataSource
                 If MyDataSource IsNot Nothing Then MyControl = AdomdDAXTable.CreateInstance(MyDataSource, MyDAXData.Query)
+            Case TypeOf MyData Is DataSource AndAlso CType(MySmartPanel.Tag, ReportPanelType).Type = QueryTypeEnum.KPIViewer
+                ' The cube's KPIs (the window's Browse KPIs), as the left-out CVReportSheet.5 made them.
+                Dim MyViewer As KPIViewerSource = KPIViewerSource.CreateInstance(CType(MyData, DataSource))
+                MyViewer.ImageList16 = Me.ImageList16
+                MyViewer.ImageList32 = Me.ImageList32
+                MyControl = MyViewer
             Case TypeOf MyData Is Cydalio.Connectors.Olap.Action AndAlso CType(MyData, Cydalio.Connectors.Olap.Action).Type = Cydalio.Connectors.Olap.ActionTypeEnum.URL
                 ' A URL action's page (the window's RunAction): the browser takes its address from the action.
                 MyControl = New WebBrowserSource() With {.Tag = MyData}

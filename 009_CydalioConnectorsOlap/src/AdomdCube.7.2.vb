@@ -146,13 +146,14 @@ Partial Public Class AdomdCube
     End Function
 
     ''' <summary>
-    ''' The collection is created on first read, so it is never Nothing, even for a cube without
-    ''' KPIs.
+    ''' The collection is created and filled with the cube's KPIs on first read, so it is never
+    ''' Nothing, even for a cube without KPIs.
     ''' </summary>
     Public Overrides ReadOnly Property KPIs As KPIs
         Get
             If mvarKPIs Is Nothing Then
                 mvarKPIs = New KPIs(Me)
+                Me.ExtractKPIs()
             End If
             Return mvarKPIs
         End Get

@@ -269,7 +269,7 @@ Partial Public Class PowerPanels
       Dim rGroup As New ReportGroupType("Group 1")
       ' The report holds one sheet with one group and one OLAP panel, all bound to the active
       ' pivot's ID.
-      Dim r1 As New ReportPanelType(QueryTypeEnum.MDXQuery, myPivot.PivotData, "PowerPanel 1", QueryUsageMode.Pivot)
+      Dim r1 As New ReportPanelType(QueryTypeEnum.KPIViewer, myPivot.QueryDataSource, "PowerPanel 1", QueryUsageMode.Pivot)
       r1.DataSource = myPivot.QueryDataSource
 
       rGroup.ReportPanelTypes.Add(r1)

@@ -192,6 +192,12 @@ Namespace Win.OLAP
                         PopupMenu.Items.Add(New ToolStripSeparator)
                         PopupMenu.Items.Add(myAdd)
                     End If
+                    ' Browse KPIs, enabled when the cube has KPIs (as the level menu of the left-out CubeObjectsSource.24.Other).
+                    MenuBrowseKPIs.Visible = True
+                    MenuBrowseKPIs.Enabled = Me.Cube IsNot Nothing AndAlso Me.Cube.KPIs.Count > 0
+                    MenuBrowseKPIs.Tag = MyData
+                    PopupMenu.Items.Add(New ToolStripSeparator)
+                    PopupMenu.Items.Add(MenuBrowseKPIs)
 
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Member)
                     MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Member).Hierarchy)

@@ -80,7 +80,7 @@ Partial Public Class CubeObjectsSource
         Me.EndUpdate()
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
-    Protected Overridable Sub OnMenuBrowseKPIs(ByVal MySender As Object, ByVal e As System.EventArgs)
+    Protected Overridable Sub OnMenuBrowseKPIs(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuBrowseKPIs.Click
         Dim tsMenu As System.Windows.Forms.ToolStripMenuItem
         Dim bError As Boolean
 
@@ -94,7 +94,7 @@ Partial Public Class CubeObjectsSource
         bError = tsMenu.Tag Is Nothing
         If bError = True Then Exit Sub
         ' The Tag is passed on as the selected object whatever its type. Only Nothing is rejected.
-        Me.OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.ObjectSelected, tsMenu.Tag)
+        Me.OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.BrowseKPIs, tsMenu.Tag)
     End Sub
 #End Region
 
