@@ -7,7 +7,7 @@ Imports Xunit
 ''' <summary>
 ''' The dashboard of a pivot and a rank analysis exported from the ribbon: Export to Excel writes each grid panel's cells
 ''' on a sheet of its own; Send as Excel hands the workbook to the mail client, whose stand-in writes the message with
-''' the workbook attached.
+''' the workbook attached; Send native does the same with the report file once the report is saved.
 ''' </summary>
 Public Class ExportMailTests
     Inherits DashboardWindowTests
@@ -50,6 +50,23 @@ Public Class ExportMailTests
             MyPart = MyPart.Substring(MyPart.IndexOf(vbCrLf & vbCrLf) + 4)
             Dim MyAttached As Byte() = Convert.FromBase64String(MyPart.Substring(0, MyPart.IndexOf("--")))
             Assert.Equal(File.ReadAllBytes(Path.Combine(Path.GetTempPath(), MyName)), MyAttached)
+        Finally
+            File.Delete(MyMessage)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SendNativeWritesTheMessageWithTheSavedReportAttached()
+        Dim MySource As Cydalio.Solutions.DataSource = SampleSource()
+        ExecuteReport(MySource, New Cydalio.Olap.Data.PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS FROM [Sales]"))
+        Dim MyReports As Cydalio.Solutions.SolutionFolder = MySource.Solution.Reports
+        Dim MyFile As Cydalio.Solutions.SolutionFile = MyReports.GetQueryFile(Path.Combine(MyReports.DisplayLocation, "Mailed.Cydalio"))
+        mvarWindow.CurrentDocument.Save(MyFile)
+        Dim MyMessage As String = Path.Combine(Outlook.MailItem.Folder, "Mailed.Cydalio.eml")
+        File.Delete(MyMessage)
+        Click("RBSendMailNative")
+        Try
+            Assert.Contains("Content-Disposition: attachment; filename=""Mailed.Cydalio""", File.ReadAllText(MyMessage))
         Finally
             File.Delete(MyMessage)
         End Try
