@@ -84,6 +84,15 @@ Partial Public Class PowerPanels
         Me.ShowExplorer(Me.SegmentationExplorer)
     End Sub
 
+    ''' <summary>The Segmentation Explorer button shows the explorer, on the current segmentation once it has run.</summary>
+    Private Sub OnRBExplorerSegmentation(ByVal MySender As Object, ByVal e As EventArgs) Handles rbtnSegmentationExplorer.Click
+        If IsSegmentationRun Then
+            Me.ShowSegmentation(CurrentSegmentation)
+        Else
+            Me.ShowExplorer(Me.SegmentationExplorer)
+        End If
+    End Sub
+
     ''' <summary>A view button shows the segmentation explorer on its page: the simulation, or a table of the segmentation.</summary>
     Private Sub OnShowSegmentationSource(ByVal MySender As Object, ByVal e As EventArgs)
         If CurrentSegmentation Is Nothing Then Exit Sub
