@@ -35,6 +35,7 @@ Partial Public Class DialogCubeConnection
 
         If MyDatabase IsNot Nothing Then
             Me.cboDatabases.Text = Myoption.Text
+            Me.txtDatabaseName.Text = MyDatabase.Name
             InitialiseCube(MyDatabase)
         End If
 
@@ -46,6 +47,7 @@ Partial Public Class DialogCubeConnection
             If MyCube IsNot Nothing Then
                 Me.mvarCube = MyCube
                 Me.cboCubes.Text = Myoption.Text
+                Me.txtCubeName.Text = MyCube.Name
             End If
         End If
 

@@ -149,6 +149,7 @@ Partial Public Class SolutionSource
 
                 If blnedi Then
 
+                    Me.InitialiseDataSources()
                     Me.ExpandAll()
 
                 End If
@@ -173,6 +174,7 @@ Partial Public Class SolutionSource
 
                 If blnadd Then
 
+                    Me.InitialiseDataSources()
                     Me.ExpandAll()
 
                 End If

@@ -6,7 +6,7 @@ Imports Xunit
 ''' <summary>
 ''' The cube connection dialog under Xvfb: connecting to the server its input panel names lists the
 ''' server's databases and the first database's cubes by name; a cube picked there names the data
-''' source, and OK (on the ribbon status bar), enabled once the database and cube are given, registers
+''' source, and OK (on the ribbon status bar), enabled once the database and cube are picked, registers
 ''' the new data source with the solution.
 ''' </summary>
 Public Class CubeConnectionDialogTests
@@ -30,9 +30,6 @@ Public Class CubeConnectionDialogTests
                 MyCubes.SelectedIndex = MyCubes.Items.IndexOf(MyCubes.Items.OfType(Of InputOption)().Single(Function(o) o.Text = "Sales"))
 
                 Assert.Equal("Sales(Sales Sample.SampleCube.xml)", MyItem("txtDSName").Text)
-                Assert.False(MyOK.Enabled)
-                MyItem("txtDatabaseName").Text = "Sales Sample"
-                MyItem("txtCubeName").Text = "Sales"
                 Assert.True(MyOK.Enabled)
 
                 ' OK registers the new data source with the solution's client.

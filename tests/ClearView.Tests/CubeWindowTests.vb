@@ -1,0 +1,175 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports C1.Win.C1InputPanel
+Imports Cydalio.ClearView
+Imports Cydalio.Solutions
+Imports Xunit
+
+''' <summary>
+''' What the tests of the cube data source and its pivot report share: the Solutions explorer's menus, a modal dialog
+''' driven while it is open, and the sample cube registered from the window as a new user does it (solution node, Add
+''' Server, Microsoft Analysis Server, the cube connection dialog), under a name of its own, unregistered at the end.
+''' </summary>
+Public MustInherit Class CubeWindowTests
+    Inherits SampleWindowTests
+
+    Protected ReadOnly mvarSourceName As String = "Sales " & Guid.NewGuid.ToString("N").Substring(0, 8)
+
+    Protected Function Explorer() As SolutionSource
+        Return FindAll(Of SolutionSource)(mvarWindow).Single()
+    End Function
+
+    Protected Shared Function FindNode(ByVal MyNodes As TreeNodeCollection, ByVal MyMatch As Func(Of TreeNode, Boolean)) As TreeNode
+        For Each MyNode As TreeNode In MyNodes
+            If MyMatch(MyNode) Then Return MyNode
+            Dim MyFound As TreeNode = FindNode(MyNode.Nodes, MyMatch)
+            If MyFound IsNot Nothing Then Return MyFound
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Right-clicks the explorer's node and gives the menu item of that text in the menu it opens (or in the item's submenu).</summary>
+    Protected Function ExplorerMenu(ByVal MyNode As TreeNode, ByVal ParamArray MyTexts As String()) As ToolStripMenuItem
+        Dim MyExplorer As SolutionSource = Explorer()
+        Raise(MyExplorer, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Right, 1, 2, 2))
+        Dim MyMenu As ContextMenuStrip = CType(Member(MyExplorer, "PopupMenu"), ContextMenuStrip)
+        MyMenu.Close()
+        Dim MyItems As ToolStripItemCollection = MyMenu.Items
+        Dim MyItem As ToolStripMenuItem = Nothing
+        For Each MyText As String In MyTexts
+            MyItem = MyItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text.StartsWith(MyText))
+            MyItems = MyItem.DropDownItems
+        Next
+        Return MyItem
+    End Function
+
+    Private mvarDialogError As Exception
+
+    ''' <summary>Runs MyWork on the open form of type T once it is shown (a modal dialog a later click opens).</summary>
+    Protected Sub WhenShown(Of T As Form)(ByVal MyWork As Action(Of T))
+        Dim MyTimer As New Timer() With {.Interval = 50}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Exit Sub
+                                     MyTimer.Dispose()
+                                     Try
+                                         MyWork(MyDialog)
+                                     Catch ex As Exception
+                                         If mvarDialogError Is Nothing Then mvarDialogError = ex
+                                         MyDialog.Close()
+                                     End Try
+                                 End Sub
+        MyTimer.Start()
+    End Sub
+
+    ''' <summary>Clicks (MyClick opens a modal dialog) and runs MyWork on the open form of type T while it is shown.</summary>
+    Protected Sub WithDialog(Of T As Form)(ByVal MyClick As Action, ByVal MyWork As Action(Of T))
+        mvarDialogError = Nothing
+        WhenShown(MyWork)
+        MyClick()
+        If mvarDialogError IsNot Nothing Then Throw New Exception(mvarDialogError.Message, mvarDialogError)
+    End Sub
+
+    ''' <summary>A control, menu item or value an object holds under this name, whatever its access.</summary>
+    Protected Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+        Const MyFlags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim MyType As Type = MyObject.GetType()
+        Do While MyType IsNot Nothing
+            Dim MyProperty As Reflection.PropertyInfo = MyType.GetProperty(MyName, MyFlags Or Reflection.BindingFlags.DeclaredOnly)
+            If MyProperty IsNot Nothing Then Return MyProperty.GetValue(MyObject, Nothing)
+            Dim MyField As Reflection.FieldInfo = MyType.GetField(MyName, MyFlags)
+            If MyField IsNot Nothing Then Return MyField.GetValue(MyObject)
+            MyType = MyType.BaseType
+        Loop
+        Throw New MissingMemberException(MyObject.GetType().Name, MyName)
+    End Function
+
+    ''' <summary>Calls a control's On... event raiser, as the user's mouse or drag does.</summary>
+    Protected Shared Sub Raise(ByVal MyControl As Control, ByVal MyName As String, ByVal MyArgs As EventArgs)
+        Dim MyType As Type = MyControl.GetType()
+        Dim MyMethod As Reflection.MethodInfo = Nothing
+        Do While MyMethod Is Nothing
+            MyMethod = MyType.GetMethod(MyName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly, Nothing, New Type() {MyArgs.GetType()}, Nothing)
+            MyType = MyType.BaseType
+        Loop
+        MyMethod.Invoke(MyControl, New Object() {MyArgs})
+    End Sub
+
+    Protected Shared Function DialogItem(ByVal MyDialog As Form, ByVal MyName As String) As InputComponent
+        Return FindAll(Of C1InputPanel)(MyDialog).Single().Items.Cast(Of InputComponent)().Single(Function(i) i.Name = MyName)
+    End Function
+
+    Protected Shared Function StatusButton(ByVal MyDialog As Form, ByVal MyName As String) As C1.Win.C1Ribbon.RibbonButton
+        Dim MyBar As C1.Win.C1Ribbon.C1StatusBar = FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(MyDialog).Single()
+        Return MyBar.RightPaneItems.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Single(Function(b) b.Name = MyName)
+    End Function
+
+    ''' <summary>The cube connection dialog: types the server, connects, picks the cube Sales, names the source; gives whether OK is enabled and clicks it then.</summary>
+    Protected Shared Function ConnectCube(ByVal MyDialog As Cydalio.Win.Connection.DialogCubeConnection, ByVal MyServer As String, ByVal MyName As String) As Boolean
+        DialogItem(MyDialog, "CboServers").Text = MyServer
+        CType(DialogItem(MyDialog, "ButtonConnect"), InputButton).PerformClick()
+        Dim MyCubes As InputComboBox = CType(DialogItem(MyDialog, "cboCubes"), InputComboBox)
+        Dim MyCube As InputOption = MyCubes.Items.OfType(Of InputOption)().FirstOrDefault(Function(o) o.Text = "Sales")
+        If MyCube IsNot Nothing Then MyCubes.SelectedIndex = MyCubes.Items.IndexOf(MyCube)
+        DialogItem(MyDialog, "txtDSName").Text = MyName
+        Dim MyOK As C1.Win.C1Ribbon.RibbonButton = StatusButton(MyDialog, "ButtonOK")
+        If Not MyOK.Enabled Then
+            MyDialog.Close()
+            Return False
+        End If
+        MyOK.PerformClick()
+        Return True
+    End Function
+
+    Protected Function PersonalSolution() As Solution
+        Return CType(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution).Tag, Solution)
+    End Function
+
+    ''' <summary>Registers the sample cube from the explorer's Add Server menu; gives the new data source.</summary>
+    Protected Function RegisterSampleCube() As DataSource
+        mvarWindow.Show()
+        Dim MyMenu As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
+        WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyMenu.PerformClick, Sub(d) Assert.True(ConnectCube(d, "SampleCube.xml", mvarSourceName)))
+        Return PersonalSolution().DataSourceClient.DataSources.Cast(Of DataSource)().Single(Function(s) s.DisplayName = mvarSourceName)
+    End Function
+
+    ''' <summary>Removes the registered source from the personal solution, as the test found it.</summary>
+    Protected Sub Unregister()
+        Dim MyClient As DataSourceClient = PersonalSolution().DataSourceClient
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        For Each MySource As DataSource In MyClient.DataSources.Cast(Of DataSource)().Where(Function(s) s.DisplayName = mvarSourceName).ToList()
+            MyClient.UnRegisterDatasource(MySource, MyError)
+        Next
+    End Sub
+
+End Class
+
+''' <summary>
+''' Registering the cube from the Solutions explorer: a server that serves no cube lists nothing and saves no source;
+''' the sample cube's server lists its database and cube, OK saves the source with both, and it shows under the
+''' solution's Data sources.
+''' </summary>
+Public Class CubeRegistrationTests
+    Inherits CubeWindowTests
+
+    <Fact>
+    Public Sub TheCubeRegistersFromTheDialogAndShowsUnderDataSources()
+        Try
+            mvarWindow.Show()
+            Dim MyMenu As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
+            Dim MyCount As Integer = PersonalSolution().DataSourceClient.DataSources.Count
+            WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyMenu.PerformClick, Sub(d) Assert.False(ConnectCube(d, "NoSuchServer", mvarSourceName)))
+            Assert.Equal(MyCount, PersonalSolution().DataSourceClient.DataSources.Count)
+
+            Dim MySource As DataSource = RegisterSampleCube()
+            Assert.Equal("Sales Sample", MySource.DatabaseName)
+            Assert.Equal("Sales", MySource.CubeName)
+            Dim MyNode As TreeNode = FindNode(Explorer().Nodes, Function(n) n.Tag Is MySource)
+            Assert.Equal(mvarSourceName, MyNode.Text)
+            Assert.IsType(Of DataSourceClient)(MyNode.Parent.Tag)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+End Class
