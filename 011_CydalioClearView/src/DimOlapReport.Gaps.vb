@@ -7,4 +7,12 @@ Partial Public Class DimOlapReport
     Private Sub InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' A node dragged from the MDX designer's browsers, dragged as the report builder takes it (CubeObjectsSource's
+    ''' OnItemDragForOlapReportBuilder, which nothing called).
+    ''' </summary>
+    Friend Sub DragForOlapReportBuilder(ByVal e As ItemDragEventArgs)
+        Me.OnItemDragForOlapReportBuilder(e)
+    End Sub
+
 End Class

@@ -66,10 +66,45 @@ Partial Public Class PowerMDXDesigner
         Dim MySource As New DimOlapReport(mvarCube, MyMode, DimensionDisplayDepth.LevelsAndMembers, DimensionUsage.Default)
         MySource.Dock = DockStyle.Fill
         If mvarCaller IsNot Nothing Then MySource.ImageList = mvarCaller.ImageList16
-        MySource.InitialiseControlState()
+        ' On the designer first: the browser shows the cube under the designer's licence.
         MyPage.Controls.Add(MySource)
+        MySource.InitialiseControlState()
+        AddHandler MySource.AfterSelect, AddressOf OnSourceAfterSelect
+        AddHandler MySource.NodeMouseClick, AddressOf OnSourceNodeMouseClick
+        AddHandler MySource.ItemDrag, AddressOf OnSourceItemDrag
+        AddHandler MySource.PropertyChanged, AddressOf OnSourcePropertyChanged
         Return MySource
     End Function
+
+    ' A node picked in a cube browser gets the browser's add-to menus for the query (PrepareContextMenu), and the data
+    ' lists take its drop (their Tag names the kind of cube object they take).
+    Private Sub OnSourceAfterSelect(ByVal MySender As Object, ByVal e As TreeViewEventArgs)
+        CType(MySender, DimOlapReport).PrepareContextMenu(Me.ParserBuilder, e.Node.Tag)
+        For Each MyData As DataOlapReport In {mvarRowData, mvarColumnData, mvarFilterData, mvarSubcubeData}
+            If MyData IsNot Nothing Then MyData.Tag = If(e.Node.Tag Is Nothing, Nothing, e.Node.Tag.GetType.FullName)
+        Next
+    End Sub
+
+    ' A click of either button picks its node first, so that the browser's menu is the clicked node's.
+    Private Sub OnSourceNodeMouseClick(ByVal MySender As Object, ByVal e As TreeNodeMouseClickEventArgs)
+        e.Node.TreeView.SelectedNode = e.Node
+    End Sub
+
+    ' A dragged node is picked first, then dragged as the report builder takes it.
+    Private Sub OnSourceItemDrag(ByVal MySender As Object, ByVal e As ItemDragEventArgs)
+        CType(e.Item, TreeNode).TreeView.SelectedNode = CType(e.Item, TreeNode)
+        CType(MySender, DimOlapReport).DragForOlapReportBuilder(e)
+    End Sub
+
+    ' The browser's add-to menu items add their object to the rows, columns, filter or sub-cube list.
+    Private Sub OnSourcePropertyChanged(ByRef MySender As CubeObjectsSource, ByVal MyProperty As CubeObjectsSourceEnum, ByRef MyData As Object)
+        Select Case MyProperty
+            Case CubeObjectsSourceEnum.eAddToRows : mvarRowData.AddPivotItem(MyData)
+            Case CubeObjectsSourceEnum.eAddToColumns : mvarColumnData.AddPivotItem(MyData)
+            Case CubeObjectsSourceEnum.eAddToFilter : mvarFilterData.AddPivotItem(MyData)
+            Case CubeObjectsSourceEnum.eAddToSubcube : mvarSubcubeData.AddPivotItem(MyData)
+        End Select
+    End Sub
 
     Private Function PlaceData(ByVal MyPanel As SmartPanel, ByVal MyType As DataOlapReportEnum) As DataOlapReport
         Dim MyData As New DataOlapReport(Me, MyType)

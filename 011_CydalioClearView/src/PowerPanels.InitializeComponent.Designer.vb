@@ -2919,6 +2919,7 @@ Partial Class PowerPanels
         AddHandler Me.RBNewAnalysisSegmentation.Click, AddressOf Me.OnRBNewAnalysisSegmentation
         AddHandler Me.RBNewAnalysisRank.Click, AddressOf Me.OnRBNewAnalysisRank
         AddHandler Me.RBNewReportOlap.Click, AddressOf Me.OnRBNewReportOlap
+        AddHandler Me.RBNewReportOlap1.Click, AddressOf Me.OnRBNewReportOlap
         AddHandler Me.RBNewReportMDXEditor.Click, AddressOf Me.OnRBNewReportMDXEditor
         AddHandler Me.RBNewSolution.Click, AddressOf Me.OnRBNewSolution
         AddHandler Me.RBOpenSolution.Click, AddressOf Me.OnRBOpenSolution

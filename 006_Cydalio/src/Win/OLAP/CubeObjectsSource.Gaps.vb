@@ -5,15 +5,18 @@ Namespace Win.OLAP
     ' their callers.
     Partial Public Class CubeObjectsSource
 
-        ' The popup menu is emptied before it is filled for the clicked object.
         ''' <summary>Raised after the edit menus' dialog was confirmed (CubeObjectsSource.3).</summary>
         Public Event ActionNode As EventHandler
 
+        ' The popup menu is emptied before it is filled for the clicked object, its add-to items made if missing and
+        ' hidden (PrepareContextMenu).
         Protected Sub ClearPopupMenu()
-            Me.PopupMenu.Items.Clear()
+            Me.PrepareContextMenu()
         End Sub
 
+        ' An item the menu offers is shown, enabled or not.
         Protected Sub MakeEnabled(ByVal MyItem As ToolStripItem, ByVal MyEnabled As Boolean)
+            MyItem.Visible = True
             MyItem.Enabled = MyEnabled
         End Sub
 
