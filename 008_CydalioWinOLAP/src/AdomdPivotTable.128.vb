@@ -11,8 +11,10 @@ Partial Public Class AdomdPivotTable
 
     Private Sub ParseParserBuilder(ByVal MyParserBuilder As ParserBuilder)
         Dim str As String
+        ' The pivot data's cube, else the data source's: a new table has no pivot data yet.
+        Dim MyCube As Cube = If(Me.Cube, mvarDataSource.Cube)
 
-        If Me.Cube Is Nothing Then
+        If MyCube Is Nothing Then
             Exit Sub
         End If
 
@@ -20,7 +22,7 @@ Partial Public Class AdomdPivotTable
         mvarParserBuilder = MyParserBuilder
 
         If mvarParserBuilder Is Nothing Then
-            mvarParserBuilder = New ParserBuilder(Me.Cube)
+            mvarParserBuilder = New ParserBuilder(MyCube)
             mvarParserBuilder.PrepareDefaultParserObjects()
         End If
 
@@ -30,7 +32,7 @@ Partial Public Class AdomdPivotTable
 
         ' If there is still no MDX, the existing pivot data is kept.
         If Not String.IsNullOrEmpty(str) Then
-            mvarPivotData = New PivotData(Me.Cube, str, False)
+            mvarPivotData = New PivotData(MyCube, str, False)
         End If
     End Sub
 
