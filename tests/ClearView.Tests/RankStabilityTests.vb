@@ -56,4 +56,26 @@ Public Class RankStabilityTests
         Assert.Equal(MyY("Accessories"), MyY("Clothing"))
     End Sub
 
+    ''' <summary>A filter member of the analysis slices its ranks: in Germany's stores Accessories lead, Bikes sell in one quarter only.</summary>
+    <Fact>
+    Public Sub AFilterMemberSlicesTheRanks()
+        Dim MySource As Cydalio.Solutions.DataSource = SampleSource()
+        Dim MyData As New RSData(MySource)
+        MyData.MeasureData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.Measures("[Measures].[Sales Amount]")))
+        MyData.RowData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.Dimensions("[Product]").Hierarchies(0).Levels(1)))
+        MyData.StartMemberData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q1]")))
+        MyData.EndMemberData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.MemberFromUniqueName("[Date].[Calendar].[Quarter].&[2023-Q4]")))
+        MyData.FilterData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.MemberFromUniqueName("[Store].[Geography].[Country].&[Germany]")))
+        Dim MySheets As New ReportSheetTypes From {New ReportSheetType("Sheet 1", MySource.ConnectionString)}
+        MySheets(0).ReportGroupTypes.Add(New ReportGroupType("Group 1"))
+        MySheets(0).ReportGroupTypes(0).ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.RankStabilityQuery, MyData, "PowerPanel 1", QueryUsageMode.Normal) With {.DataSource = MySource})
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, True)
+        Wait()
+
+        Dim MyTable As Cydalio.Win.OLAP.RankTrendTable = mvarWindow.RankTrendTable
+        Dim MyRow As Integer = Enumerable.Range(1, MyTable.Rows.Count - 1).Single(Function(r) CStr(MyTable(r, 0)) = "Accessories")
+        Assert.Equal({"1", "1", "2", "1"}, Enumerable.Range(1, 4).Select(Function(c) CStr(MyTable(MyRow, c))).ToArray())
+    End Sub
+
 End Class

@@ -438,7 +438,7 @@ Namespace BIAnalysis.RankStability
                     ' The filter parser supplies two things: the WHERE text, which is appended
                     ' after FROM, and any WITH definitions the filters need.
                     If Me.FilterData.Count > 0 Then
-                        lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, False)
+                        lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, True)
 
                         lmRefParser.PrepareWhereMdx(True)
                         lsWhereMdx = lmRefParser.SelectMdx
@@ -617,7 +617,7 @@ Namespace BIAnalysis.RankStability
                         If Me.FilterData.Count > 0 Then
                             Dim lmRefParser As Cydalio.OlapParser.Parser
 
-                            lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, False)
+                            lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, True)
 
                             lmRefParser.PrepareWhereMdx(True)
                             lsRankWithMdx = lmRefParser.SelectMdx
@@ -1008,7 +1008,7 @@ Namespace BIAnalysis.RankStability
                     End If
 
                     If Me.FilterData.Count > 0 Then
-                        lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, False)
+                        lmRefParser = Cydalio.OlapParser.Parser.CreateInstance(Olap.Data.PivotAxisIndex.AxisFilter, Me.FilterData, True)
 
                         lmRefParser.PrepareWhereMdx(True)
                         lsRankWithMdx = lmRefParser.SelectMdx
