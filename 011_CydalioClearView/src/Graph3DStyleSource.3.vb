@@ -142,7 +142,8 @@ Partial Public Class Graph3DStyleSource
             End Select
 
             ' The order of these items fixes the indices used by the Select Case below, so both
-            ' must change together.
+            ' must change together; the list holds only them.
+            CboSelectedArea.Items.Clear()
             CboSelectedArea.Items.Add(New ComboItemStyle(mvarPivotGraph.Style, STYLE_NAME_CHART))
             CboSelectedArea.Items.Add(New ComboItemStyle(mvarPivotGraph.ChartArea.Style, STYLE_NAME_CHART_AREA))
             CboSelectedArea.Items.Add(New ComboItemStyle(mvarPivotGraph.ChartArea.Style, STYLE_NAME_PLOT_AREA))

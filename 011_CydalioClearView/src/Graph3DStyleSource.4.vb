@@ -35,7 +35,7 @@ Partial Public Class Graph3DStyleSource
             ' itself. The font, border, alignment and hatch controls stay disabled.
             mvarBoolean = Me.IsPlotAreaSelected
             If mvarBoolean = True Then
-                mvarGraph = CType(Me.Caller, PivotGraph3D)
+                mvarGraph = Me.PivotGraph3D
                 mvarBoolean = mvarGraph Is Nothing
                 If mvarBoolean = True Then Exit Try
                 ButtonBackcolor1.BackColor = mvarGraph.Chart3D.ChartArea.BackColor
@@ -117,9 +117,9 @@ Partial Public Class Graph3DStyleSource
             mvarBooleanValue = mvarSelectedObject.GetType IsNot GetType(ComboItemStyle)
             If mvarBooleanValue = True Then Return Nothing
             mvarSelectedItem = CType(mvarSelectedObject, ComboItemStyle)
-            mvarBooleanValue = mvarSelectedItem.Value Is Nothing
+            mvarBooleanValue = mvarSelectedItem.Style Is Nothing
             If mvarBooleanValue = True Then Return Nothing
-            Style = CType(mvarSelectedItem.Value, Style)
+            Style = mvarSelectedItem.Style
         End Get
     End Property
 
@@ -132,8 +132,8 @@ Partial Public Class Graph3DStyleSource
             If mvarBoolean2 = True Then
                 mvarBoolean1 = False
             Else
-                ' True whenever ItemStyles holds a "PlotArea" key, whatever item is picked in
-                ' cboSelectedArea. False when ItemStyles is Nothing.
+                ' True when the item picked in cboSelectedArea is the plot area. False when
+                ' ItemStyles is Nothing.
                 mvarBoolean1 = Me.ItemStyles.ContainsKey(STYLE_NAME_PLOT_AREA)
             End If
             IsPlotAreaSelected = mvarBoolean1
@@ -160,7 +160,7 @@ Partial Public Class Graph3DStyleSource
             mvarBoolean = Me.IsPlotAreaSelected
             ' The plot area color goes to the chart's ChartArea, not to the selected style.
             If mvarBoolean = True Then
-                mvarGraph = CType(Me.Caller, PivotGraph3D)
+                mvarGraph = Me.PivotGraph3D
                 mvarBoolean = mvarGraph Is Nothing
                 If mvarBoolean = True Then Exit Sub
                 mvarGraph.Chart3D.ChartArea.BackColor = Me.ColorDialog1.Color

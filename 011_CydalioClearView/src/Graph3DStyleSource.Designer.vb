@@ -44,6 +44,7 @@ Partial Class Graph3DStyleSource
         Me.CboRotation = New C1.Win.C1InputPanel.InputComboBox
         Me.GHColorset = New C1.Win.C1InputPanel.InputGroupHeader
         Me.CboColorset = New C1.Win.C1InputPanel.InputComboBox
+        Me.CboColorGeneration = New C1.Win.C1InputPanel.InputComboBox
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog
         Me.FontDialog1 = New System.Windows.Forms.FontDialog
         CType(Me.MainInputPanel, System.ComponentModel.ISupportInitialize).BeginInit()

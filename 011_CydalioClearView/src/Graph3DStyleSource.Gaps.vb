@@ -4,13 +4,12 @@ Imports C1.Win.C1Chart3D
 
 Partial Public Class Graph3DStyleSource
 
-    ' The styles the area list offers, by the name it shows them under.
+    ' The style picked in the area list, by the name it shows it under (none when no style is picked).
     Private ReadOnly Property ItemStyles() As Dictionary(Of String, Style)
         Get
             Dim MyStyles As New Dictionary(Of String, Style)
-            For Each MyItem As Object In Me.CboSelectedArea.Items
-                If TypeOf MyItem Is ComboItemStyle Then MyStyles(CType(MyItem, ComboItemStyle).DisplayName) = CType(MyItem, ComboItemStyle).Style
-            Next
+            Dim MyItem As Object = Me.CboSelectedArea.SelectedItem
+            If TypeOf MyItem Is ComboItemStyle Then MyStyles(CType(MyItem, ComboItemStyle).DisplayName) = CType(MyItem, ComboItemStyle).Style
             Return MyStyles
         End Get
     End Property

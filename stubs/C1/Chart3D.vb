@@ -152,11 +152,49 @@ Namespace C1.Win.C1Chart3D
         Public Property Thickness As Integer = 1
     End Class
 
+    ''' <summary>Colors, font, alignment and border of a chart element: a change of its colours or font draws the chart again.</summary>
     Public Class Style
-        Public Property BackColor As Color = Color.Transparent
-        Public Property BackColor2 As Color = Color.Transparent
-        Public Property ForeColor As Color = Color.Black
-        Public Property Font As Font = SystemFonts.DefaultFont
+        Friend mChart As Control
+        Private mBackColor As Color = Color.Transparent
+        Public Property BackColor As Color
+            Get
+                Return mBackColor
+            End Get
+            Set(value As Color)
+                mBackColor = value
+                If mChart IsNot Nothing Then mChart.Invalidate()
+            End Set
+        End Property
+        Private mBackColor2 As Color = Color.Transparent
+        Public Property BackColor2 As Color
+            Get
+                Return mBackColor2
+            End Get
+            Set(value As Color)
+                mBackColor2 = value
+                If mChart IsNot Nothing Then mChart.Invalidate()
+            End Set
+        End Property
+        Private mForeColor As Color = Color.Black
+        Public Property ForeColor As Color
+            Get
+                Return mForeColor
+            End Get
+            Set(value As Color)
+                mForeColor = value
+                If mChart IsNot Nothing Then mChart.Invalidate()
+            End Set
+        End Property
+        Private mFont As Font = SystemFonts.DefaultFont
+        Public Property Font As Font
+            Get
+                Return mFont
+            End Get
+            Set(value As Font)
+                mFont = value
+                If mChart IsNot Nothing Then mChart.Invalidate()
+            End Set
+        End Property
         Public Property GradientStyle As Integer
         Public Property Gradient As Integer
             Get
@@ -614,6 +652,9 @@ Namespace C1.Win.C1Chart3D
 
         Public Sub New()
             ChartArea.DataSeries = New Chart3DDataSeries(ChartGroups)
+            For Each MyStyle As Style In {Header.Style, Footer.Style, Legend.Style, ChartArea.Style, Style}
+                MyStyle.mChart = Me
+            Next
             DoubleBuffered = True
             SetStyle(ControlStyles.ResizeRedraw, True)
             BackColor = Color.White
@@ -625,10 +666,11 @@ Namespace C1.Win.C1Chart3D
             Invalidate()
         End Sub
 
-        ''' <summary>Draws the header and the data grid as cells shaded from the bottom to the top color.</summary>
+        ''' <summary>Draws the chart's background colour, the header and the data grid as cells shaded from the bottom to the top color.</summary>
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
             Dim g = e.Graphics
+            If Style.BackColor.A > 0 Then g.Clear(Style.BackColor)
             Dim area = Rectangle.Inflate(ClientRectangle, -8, -8)
             If Header.Visible AndAlso Header.Text <> "" Then
                 TextRenderer.DrawText(g, Header.Text, Header.Style.Font, New Rectangle(area.Left, area.Top, area.Width, 20), Header.Style.ForeColor, TextFormatFlags.HorizontalCenter)
