@@ -12,21 +12,13 @@ Imports Xunit
 ''' the fact rows behind the cell (the ADOMD stand-in's DRILLTHROUGH), and its Export to Excel writes them to a real .xls.
 ''' </summary>
 Public Class DrillThroughTests
-    Inherits SampleWindowTests
+    Inherits CategoryPivotTests
 
     <Fact>
     Public Sub ACellsDrillThroughListsItsFactRowsAndExportsThemToExcel()
-        Dim MySource As DataSource = SampleSource()
-        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
-        Wait()
-        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
-        Dim MyRow As Integer = Enumerable.Range(0, MyTable.Rows.Count).Single(Function(r) CStr(MyTable(r, 0)) = "Bikes")
-        Dim MyCell As Drawing.Rectangle = MyTable.GetCellRect(MyRow, 1)
-        Dim MyClick As New MouseEventArgs(MouseButtons.Right, 1, MyCell.X + 2, MyCell.Y + 2, 0)
-        GetType(Control).GetMethod("OnMouseMove", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyTable, {MyClick})
-        ' The grid's right mouse-up on a data cell opens the cell's menu.
-        MyTable.GetType().GetMethod("OnGridRightMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyTable, {MyClick})
-        Dim MyActions As ToolStripMenuItem = CType(DAXEditorTests.Member(MyTable, "PopupMenu"), ContextMenuStrip).Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Drill Through Actions...")
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteCategoryPivot(False)
+        Dim MyMenu As ContextMenuStrip = RightClick(MyTable, Enumerable.Range(0, MyTable.Rows.Count).Single(Function(r) CStr(MyTable(r, 0)) = "Bikes"), 1)
+        Dim MyActions As ToolStripMenuItem = MyMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Drill Through Actions...")
         Dim MyAction As ToolStripItem = MyActions.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "Sales Details")
         Dim MyFile As String = Path.Combine(Path.GetTempPath(), "DrillThroughTests" & Guid.NewGuid.ToString("N") & ".xls")
         Dim MyHeader As String() = Nothing
