@@ -5,7 +5,8 @@ Partial Public Class SheetSource
     ''' <summary>
     ''' The sheet as it is now (New Window, Duplicate Sheet, Save): its name, type and direction, its groups in order and
     ''' their panels, each with its caption and the query its content runs: a pivot table's query builder or pivot data,
-    ''' a rank trend table's rank data; other content keeps the query its panel was made with, an empty panel none.
+    ''' a rank trend table's rank data, a SQL or DAX table's query, a segmentation's data; other content keeps the query
+    ''' its panel was made with, an empty panel none.
     ''' </summary>
     Public Overrides Function GetReportSheet() As Cydalio.Solutions.ReportSheetType
         Dim MySheet As New Cydalio.Solutions.ReportSheetType(Me.Text, Me.ReportSheetType.Tag)
@@ -46,6 +47,17 @@ Partial Public Class SheetSource
                 Dim MyData As Cydalio.BIAnalysis.RankStability.RSData = CType(MyContent, Cydalio.Win.OLAP.RankTrendTable).RSData
                 MyType = Cydalio.Solutions.QueryTypeEnum.RankStabilityQuery : MyQuery = MyData : MyMode = Cydalio.Solutions.QueryUsageMode.Normal
                 If MyData IsNot Nothing Then MyDataSource = MyData.DataSource
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.SQLTable
+                Dim MyTable As Cydalio.Solutions.IQuery = CType(MyContent, Cydalio.Solutions.IQuery)
+                MyType = Cydalio.Solutions.QueryTypeEnum.MSSQLQuery : MyDataSource = MyTable.QueryDataSource
+                MyQuery = New Cydalio.Win.OLAP.SQLData With {.DataSource = MyTable.QueryDataSource, .Query = MyTable.CommandText}
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.DAXTable
+                Dim MyTable As Cydalio.Solutions.IQuery = CType(MyContent, Cydalio.Solutions.IQuery)
+                MyType = Cydalio.Solutions.QueryTypeEnum.DAXQuery : MyDataSource = MyTable.QueryDataSource
+                MyQuery = New Cydalio.Win.OLAP.DAXData With {.DataSource = MyTable.QueryDataSource, .Query = MyTable.CommandText}
+            Case TypeOf MyContent Is Cydalio.BIAnalysis.Segmentation.SegmentationControl
+                Dim MySegmentation As Cydalio.BIAnalysis.Segmentation.SegmentationControl = CType(MyContent, Cydalio.BIAnalysis.Segmentation.SegmentationControl)
+                MyType = Cydalio.Solutions.QueryTypeEnum.SegmentationQuery : MyQuery = MySegmentation.SAData : MyDataSource = MySegmentation.QueryDataSource
         End Select
         Dim MyReportPanel As New Cydalio.Solutions.ReportPanelType(MyType, MyQuery, If(MyPanel.CPHeaders.Count > 0, MyPanel.CPHeaders(0).Text, MyPanel.Name), MyMode)
         MyReportPanel.DataSource = MyDataSource
