@@ -199,6 +199,7 @@ Partial Public Class SolutionSource
 
                         ' This runs only after the copy is created and registered.
                         CType(Me.Caller, IStatusBar).InitialiseRibbon()
+                        Me.InitialiseDataSources()
                     End If
                 End If
 
@@ -231,6 +232,11 @@ Partial Public Class SolutionSource
 
                                 ' Add Dummy Node
                                 vNode.Nodes.Add(New TreeNode("_node_Dummy_"))
+
+                                ' As for a pasted file, a target's placeholder goes, so it does not show beside the folder.
+                                If IsDummyNode(mvarSelectedNode) Then
+                                    mvarSelectedNode.Nodes.Clear()
+                                End If
 
                                 ' Add Empty Node
                                 mvarSelectedNode.Nodes.Add(vNode)

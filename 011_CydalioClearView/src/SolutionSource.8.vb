@@ -222,6 +222,7 @@ Partial Public Class SolutionSource
 
                 If blnedi Then
 
+                    Me.InitialiseDataSources()
                     Me.ExpandAll()
 
                 End If
@@ -246,6 +247,7 @@ Partial Public Class SolutionSource
 
                 If blnadd Then
 
+                    Me.InitialiseDataSources()
                     Me.ExpandAll()
 
                 End If

@@ -253,4 +253,33 @@ Public Class SolutionsExplorerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AServerAddedOrADataSourcePastedIsListedAtOnce()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            WhenShown(Function(f) TypeOf f Is Cydalio.Win.Connection.DialogCubeConnection,
+                      Sub(f)
+                          Dim MyPanel As C1.Win.C1InputPanel.C1InputPanel = FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(f).Single()
+                          Dim MyItem = Function(MyText As String) MyPanel.Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(i) i.Name = MyText)
+                          MyItem("CboServers").Text = "SampleCube.xml"
+                          CType(MyItem("ButtonConnect"), C1.Win.C1InputPanel.InputButton).PerformClick()
+                          Dim MyCubes As C1.Win.C1InputPanel.InputComboBox = CType(MyItem("cboCubes"), C1.Win.C1InputPanel.InputComboBox)
+                          MyCubes.SelectedIndex = MyCubes.Items.IndexOf(MyCubes.Items.OfType(Of C1.Win.C1InputPanel.InputOption)().Single(Function(o) o.Text = "Sales"))
+                          MyItem("txtDSName").Text = "Added"
+                          MyItem("txtDatabaseName").Text = "Sales Sample"
+                          MyItem("txtCubeName").Text = "Sales"
+                          FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(f).Single().RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                      End Sub)
+            ClickMenu(Node(MyName, "Data sources"), "Add Server", "Microsoft Analysis Server...")
+            Assert.Equal({"Sales", "Added"}, Texts(Node(MyName, "Data sources")))
+
+            ClickMenu(Node(MyName, "Data sources", "Sales"), "Copy")
+            ClickMenu(Node(MyName, "Data sources"), "Paste")
+            Assert.Equal({"Sales", "Added", "Sales 1"}, Texts(Node(MyName, "Data sources")))
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
 End Class
