@@ -157,7 +157,9 @@ Public Class CVPrintDocument
         ' generation take effect.
         Me.mvarCVPageSettings = MyCVPageSettings
 
-        ' The pages take the settings' paper, orientation and margins (hundredths of an inch).
+        ' The pages take the settings' paper, orientation and margins (hundredths of an inch); without a printer the
+        ' settings have none to give (they throw InvalidPrinterException) and the pages keep their defaults.
+        If Not MyCVPageSettings.PrinterSettings.IsValid Then Return
         With Me.PageLayouts.Default.PageSettings
             .Width = New Unit(MyCVPageSettings.PaperSize.Width / 100.0, UnitTypeEnum.Inch)
             .Height = New Unit(MyCVPageSettings.PaperSize.Height / 100.0, UnitTypeEnum.Inch)
