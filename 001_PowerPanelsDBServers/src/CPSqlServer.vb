@@ -223,7 +223,7 @@ Public NotInheritable Class CPSqlServer
                         ' instead.
                         lResult.IsSucess = CBool(cmdSqlServer.Parameters("@success").Value)
 
-                        If (lResult.IsSucess AndAlso lResult.ParameterCount > 1) Then
+                        If (lResult.IsSucess AndAlso lResult.ParameterCount > 0) Then
                             For Each par As PPParameter In lResult.Parameters
                                 par.Value = cmdSqlServer.Parameters(par.ParameterName).Value
                             Next

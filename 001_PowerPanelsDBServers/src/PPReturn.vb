@@ -163,8 +163,10 @@ Public Class PPReturn
             'Prepare columns
             For j = 1 To fieldCount
                 ' Columns are added without names, so DataTable assigns Column1, Column2 and so
-                ' on; callers must address values by position.
+                ' on; callers must address values by position. Each takes the reader's type, so a
+                ' value keeps its type (a GUID stays a Guid) rather than becoming a String.
                 newColumn = New DataColumn
+                newColumn.DataType = MySqlDataReader.GetFieldType(j - 1)
                 schemaTable.Columns.Add(newColumn)
             Next
             'Prepare columns

@@ -74,6 +74,13 @@ Public MustInherit Class BaseObject
     Public Overridable Sub Refresh() Implements Cydalio.Common.IBaseObject.Refresh
     End Sub
 
+    ''' <summary>
+    ''' The entry's name, which the explorers show for it (their nodes take the entry's ToString).
+    ''' </summary>
+    Public Overrides Function ToString() As String
+        Return ObjectName
+    End Function
+
 End Class
 
 ''' <summary>

@@ -544,7 +544,10 @@ Public Class PowerPanelsRepository
                                 retvar.CreationDate = CType(mvarRow(4), Date)
 
                                 ' Goes through the property rather than the field, so the root
-                                ' groups are loaded first when the cache is empty.
+                                ' groups are loaded first when the cache is empty; loaded only now,
+                                ' they already hold the new group, and that one is returned.
+                                Dim MyLoaded As ReportGroup = ReportGroups.FirstOrDefault(Function(g) g.ObjectGUID.Equals(retvar.ObjectGUID))
+                                If MyLoaded IsNot Nothing Then Return MyLoaded
                                 ReportGroups.Add(retvar)
                                 ' Only the first returned row is used.
                                 Return retvar

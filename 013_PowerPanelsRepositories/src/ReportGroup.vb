@@ -218,6 +218,9 @@ Partial Public Class ReportGroup
                         Entity.ObjectName = CType(Row.Item(2), String)
                         Entity.Description = CType(Row.Item(3), String)
                         Entity.CreationDate = CType(Row.Item(4), Date)
+                        ' Child groups read only now already hold the new one: that one is returned.
+                        Dim MyLoaded As ReportGroup = Me.ReportGroups.FirstOrDefault(Function(g) g.ObjectGUID.Equals(Entity.ObjectGUID))
+                        If MyLoaded IsNot Nothing Then Return MyLoaded
                         Me.ReportGroups.Add(Entity)
                         Return Entity
                     Next
