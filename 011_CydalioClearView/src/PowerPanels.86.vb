@@ -95,6 +95,7 @@ Partial Public Class PowerPanels
         Try
             'Selecting the report group
             mvarRepositoryConnection.DocumentName = mvarDocumentName
+            mvarRepositoryConnection.Command = Me.GetRepositoryCommand(mvarMyDocument)
             Call mvarRepositoryConnection.ShowDialog()
             mvarCount = mvarRepositoryConnection.DialogOk
             If mvarCount Then

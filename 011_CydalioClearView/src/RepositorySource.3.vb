@@ -27,6 +27,8 @@ Partial Public Class RepositorySource
         MenuDelete.Enabled = False
         MenuRepositorySettings.Enabled = False
         MenuRename.Enabled = False
+        MenuRefresh.Enabled = False
+        MenuShareWith.Enabled = False
         PopupMenu.Items.Clear()
 
         Dim IsNothingDO As Boolean = (MyDataObject Is Nothing)
@@ -46,12 +48,14 @@ Partial Public Class RepositorySource
                 MenuDisconnect.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
                 MenuNewReportGroup.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
                 MenuRepositorySettings.Enabled = CType(Me.SelectedNode.Tag, PowerPanelsRepository).Authenticated
+                MenuRefresh.Enabled = MenuNewReportGroup.Enabled
                 PopupMenu.Items.Add(MenuUnregister)
                 PopupMenu.Items.Add(New ToolStripSeparator)
                 PopupMenu.Items.Add(MenuConnect)
                 PopupMenu.Items.Add(MenuDisconnect)
                 PopupMenu.Items.Add(New ToolStripSeparator)
                 PopupMenu.Items.Add(MenuNewReportGroup)
+                PopupMenu.Items.Add(MenuRefresh)
                 PopupMenu.Items.Add(New ToolStripSeparator)
                 PopupMenu.Items.Add(MenuRepositorySettings)
             Case (Me.SelectedNode.Tag.GetType() Is GetType(ReportGroup))
@@ -60,7 +64,9 @@ Partial Public Class RepositorySource
                 ' rights.
                 MenuDelete.Enabled = MenuNewReportGroup.Enabled AndAlso CType(Me.SelectedNode.Tag, ReportGroup).Repository.IsAdmin
                 MenuRename.Enabled = MenuDelete.Enabled
+                MenuRefresh.Enabled = MenuNewReportGroup.Enabled
                 PopupMenu.Items.Add(MenuNewReportGroup)
+                PopupMenu.Items.Add(MenuRefresh)
                 PopupMenu.Items.Add(New ToolStripSeparator)
                 PopupMenu.Items.Add(MenuRename)
                 PopupMenu.Items.Add(New ToolStripSeparator)
@@ -71,7 +77,9 @@ Partial Public Class RepositorySource
                 ' follow the administrator flag.
                 MenuExecute.Enabled = CType(Me.SelectedNode.Tag, Report).Repository.Authenticated
                 MenuRename.Enabled = MenuDelete.Enabled
+                MenuShareWith.Enabled = MenuExecute.Enabled
                 PopupMenu.Items.Add(MenuExecute)
+                PopupMenu.Items.Add(MenuShareWith)
                 PopupMenu.Items.Add(New ToolStripSeparator)
                 PopupMenu.Items.Add(MenuRename)
                 PopupMenu.Items.Add(New ToolStripSeparator)

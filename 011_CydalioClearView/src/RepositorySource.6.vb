@@ -46,10 +46,9 @@ Partial Public Class RepositorySource
 
                     Me.SelectedNode.Remove()
 
-                    ' Top-level groups have this tree as their Parent and live in the
-                    ' repository's ReportGroups; nested groups live in their parent's
-                    ' ChildGroups.
-                    If ReportGroup.Parent Is Me Then
+                    ' Top-level groups are their own Parent and live in the repository's
+                    ' ReportGroups; nested groups live in their parent's ChildGroups.
+                    If ReportGroup.Parent Is ReportGroup Then
                         If ReportGroup.Repository.ReportGroups.Count > 0 Then
                             ReportGroup.Repository.ReportGroups.Remove(ReportGroup)
                         End If

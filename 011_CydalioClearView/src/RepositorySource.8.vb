@@ -46,7 +46,18 @@ Partial Public Class RepositorySource
         ' Must be reset before each search, because FindParentNode returns at once while this
         ' still holds a node.
         mvarFindNode = Nothing
-        FindParentNode(MyReportGroup, Me.Nodes)
+        If MyReportGroup.Parent Is MyReportGroup Then
+            ' A root group is its own Parent: its node goes under its repository's node, whose
+            ' groups are loaded first as FindParentNode loads a group's.
+            For Each MyNode In Me.Nodes
+                If MyNode.Tag Is MyReportGroup.Repository Then mvarFindNode = MyNode
+            Next
+            If mvarFindNode IsNot Nothing AndAlso mvarFindNode.Nodes.Count = 1 AndAlso mvarFindNode.Nodes(0).Text.Equals("_node_Dummy_") Then
+                AddReportGroupsAndReports(mvarFindNode)
+            End If
+        Else
+            FindParentNode(MyReportGroup, Me.Nodes)
+        End If
         If Not mvarFindNode Is Nothing AndAlso Not mvarFindNode.Tag Is Nothing Then
             Matched = False
             If mvarFindNode.Nodes.Count > 0 Then

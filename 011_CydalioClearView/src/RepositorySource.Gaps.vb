@@ -1,4 +1,4 @@
-' RepositorySource: a member its own code uses and no file of the first commit holds (issue 12).
+' RepositorySource: members its own code uses and no file of the first commit holds (issues 12, 29).
 
 Partial Public Class RepositorySource
 
@@ -29,5 +29,18 @@ Partial Public Class RepositorySource
         If MyCut Then MyTitle = MyTitle.Substring(0, MyTitle.Length - 3)
         Return MyTitle.StartsWith(MyName) OrElse (MyCut AndAlso MyName.StartsWith(MyTitle))
     End Function
+
+    ' UnRegister (its menu item had no handler): the solution client forgets the repository, and its node goes.
+    Private Sub OnMenuUnregister(ByVal MySender As Object, ByVal e As System.EventArgs) Handles MenuUnregister.Click
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        If Me.SelectedNode Is Nothing OrElse Not TypeOf Me.SelectedNode.Tag Is Global.PowerPanels.Repositories.PowerPanelsRepository Then Exit Sub
+        Dim MyRepository As Global.PowerPanels.Repositories.PowerPanelsRepository = CType(Me.SelectedNode.Tag, Global.PowerPanels.Repositories.PowerPanelsRepository)
+        If CType(Me.Caller.SolutionClient, Cydalio.Solutions.SolutionClient).UnRegisterPowerPanelsRepository(MyRepository, MyError) Then
+            MyRepository.Disconnect()
+            Me.SelectedNode.Remove()
+        ElseIf MyError IsNot Nothing Then
+            MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
 
 End Class

@@ -17,7 +17,8 @@ Public Class SqlServerTests
 
     Private Const Query As String = "SELECT p.Category, SUM(s.Amount) AS Total FROM Sales s JOIN Products p ON p.ProductID = s.ProductID WHERE s.Quantity > 1 GROUP BY p.Category"
 
-    Private Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+    ' A field or property of the program's object, whatever its access (the dialogs' controls are Friend).
+    Friend Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
         Dim MyFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
         Dim MyProperty As PropertyInfo = MyObject.GetType.GetProperty(MyName, MyFlags)
         If MyProperty IsNot Nothing Then Return MyProperty.GetValue(MyObject, Nothing)

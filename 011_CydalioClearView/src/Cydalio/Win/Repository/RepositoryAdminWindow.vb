@@ -231,7 +231,8 @@ Public Class RepositoryAdminWindow
         Me.ImageListRepository.ColorDepth = ColorDepth.Depth32Bit
         Me.ImageListRepository.ImageSize = New System.Drawing.Size(16, 16)
 
-        thisAssembly = Assembly.GetExecutingAssembly()
+        ' The network icon is 010's (Cydalio.Win.Connection), which embeds it under this name.
+        thisAssembly = GetType(Cydalio.Win.Connection.DialogSelectServer).Assembly
 
         ' GetManifestResourceStream returns Nothing when no resource has this exact manifest name,
         ' and the Icon constructor then throws.
@@ -261,6 +262,12 @@ Public Class RepositoryAdminWindow
         ' The Users panel button reuses the New User group button images.
         Me.C1PanelUsers.Button.Image = Me.RBNewUsergroup.LargeImage
         Me.C1PanelUsers.Button.SmallImage = Me.RBNewUsergroup.SmallImage
+
+        ' The Servers and Objects panels hold the window's server and object explorers.
+        Dim MyServerSource As New RepositoryServerSource(Me) With {.Dock = DockStyle.Fill}
+        Me.C1PanelServers.Controls.Add(MyServerSource)
+        Dim MyObjectsSource As New RepositoryObjectsSource(Me) With {.Dock = DockStyle.Fill}
+        Me.C1PanelObjects.Controls.Add(MyObjectsSource)
 
     End Sub
 

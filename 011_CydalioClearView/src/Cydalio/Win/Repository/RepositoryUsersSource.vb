@@ -553,7 +553,6 @@ Namespace Global.Cydalio.Win.Repository
                         ' The node is removed only when the repository delete reports success.
                         ' Otherwise it stays, and any error description is shown.
                         Me.SelectedNode.Remove()
-                        MyUserGroup.Delete(MyApplicationError)
                     Else
                         MyFlag = Not MyApplicationError Is Nothing
                         If MyFlag = True Then

@@ -1,0 +1,199 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Cydalio.ClearView
+Imports PowerPanels.Repositories
+Imports Xunit
+
+''' <summary>
+''' The repository on the SQL Server stand-in (stubs/SqlServer, started by .ci/run), as the main window's Repositories
+''' explorer and ribbon reach it: connect with the README's login (admin), report groups, publish and open, share, and
+''' the administration window's user groups and users. Each modal dialog is filled and accepted once it shows.
+''' </summary>
+Public Class RepositoryTests
+    Inherits SampleWindowTests
+
+    Private ReadOnly mvarName As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+
+    ' Runs MyAction on the first shown form whose type name holds MyTypeName, from the dialog's own message loop.
+    Private Shared Sub OnDialog(ByVal MyTypeName As String, ByVal MyAction As Action(Of Form))
+        Dim MyTimer As New Timer With {.Interval = 50}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType.Name.Contains(MyTypeName))
+                                     If MyForm Is Nothing Then Exit Sub
+                                     MyTimer.Stop()
+                                     MyAction(MyForm)
+                                 End Sub
+        MyTimer.Start()
+    End Sub
+
+    Private Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+        Return SqlServerTests.Member(MyObject, MyName)
+    End Function
+
+    Private ReadOnly Property Explorer As TreeView
+        Get
+            Return CType(Member(mvarWindow, "RepositoriesSource"), TreeView)
+        End Get
+    End Property
+
+    ' The ribbon's Connect: the connection dialog with the login typed in; the explorer's node of the repository.
+    Private Function Connect(ByVal MyPassword As String) As TreeNode
+        mvarWindow.Show()
+        OnDialog("FormConnectToRepository", Sub(f)
+                                                 Member(f, "textBoxServer").Text = "localhost"
+                                                 Member(f, "RBStandardLogon").Checked = True
+                                                 Member(f, "textBoxUserName").Text = "admin"
+                                                 Member(f, "textBoxPassword").Text = MyPassword
+                                                 Member(f, "ButtonSelectDatabase").PerformClick()
+                                                 Member(f, "CboDatabases").Text = "PowerPanelsRepository"
+                                                 Member(f, "txtDSName").Text = "Repository " & mvarName
+                                                 If MyPassword <> "PowerPanels1" Then OnDialog("MessageBox", Sub(m) m.Close())
+                                                 Member(f, "ButtonOK").PerformClick()
+                                                 If MyPassword <> "PowerPanels1" Then OnDialog("FormConnectToRepository", Sub(c) Member(c, "ButtonCancel").PerformClick())
+                                             End Sub)
+        Member(mvarWindow, "RBRepositoryConnect").PerformClick()
+        Return Explorer.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "Repository " & mvarName)
+    End Function
+
+    ' A right click on the node, then the click of its menu item.
+    Private Sub MenuClick(ByVal MyNode As TreeNode, ByVal MyText As String)
+        Explorer.GetType.GetMethod("Me_NodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Explorer,
+            New Object() {Explorer, New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Right, 1, 1, 1)})
+        CType(Member(Explorer, "PopupMenu"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(i) i.Text.StartsWith(MyText)).PerformClick()
+    End Sub
+
+    Private Sub NewGroup(ByVal MyNode As TreeNode, ByVal MyGroupName As String)
+        OnDialog("FormRepositoryReportGroup", Sub(f)
+                                                   Member(f, "txtDisplayName").Text = MyGroupName
+                                                   Member(f, "ButtonOK").PerformClick()
+                                               End Sub)
+        MenuClick(MyNode, "New report group")
+    End Sub
+
+    Private Function Find(ByVal MyText As String) As TreeNode
+        Dim MyNodes As IEnumerable(Of TreeNode) = Explorer.Nodes.Cast(Of TreeNode)
+        Do While MyNodes.Any()
+            Dim MyFound As TreeNode = MyNodes.FirstOrDefault(Function(n) n.Text = MyText)
+            If MyFound IsNot Nothing Then Return MyFound
+            MyNodes = MyNodes.SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).ToList()
+        Loop
+        Return Nothing
+    End Function
+
+    Private Shared Sub PickGroup(ByVal MyDialog As Form, ByVal MyGroupName As String)
+        Dim MyTree As TreeView = CType(Member(MyDialog, "tvDataSources"), TreeView)
+        MyTree.ExpandAll()
+        Dim MyNode As TreeNode = MyTree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = MyGroupName)
+        MyDialog.GetType.GetMethod("Me_NodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyDialog,
+            New Object() {MyTree, New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Left, 1, 1, 1)})
+        Member(MyDialog, "ButtonOK").PerformClick()
+    End Sub
+
+    ' The new user dialog: a guest user of the group Analysts, picked in the user group dialog.
+    Private Sub NewUser(ByVal MyDialog As Form)
+        Member(MyDialog, "ChkAD").Checked = False
+        Member(MyDialog, "txtName").Text = "jane" & mvarName
+        Member(MyDialog, "txtGuestName").Text = "jane" & mvarName
+        Member(MyDialog, "txtGuestPassword").Text = "secret"
+        OnDialog("FormSelectUserGroup", Sub(s)
+                                            Dim MyList As ListView = CType(Member(s, "lvSelectDataSource"), ListView)
+                                            Dim MyItem As ListViewItem = MyList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Analysts " & mvarName)
+                                            s.GetType.GetMethod("lvSelectDataSource_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(s,
+                                                New Object() {MyList, New MouseEventArgs(MouseButtons.Left, 1, MyItem.Bounds.X + 5, MyItem.Bounds.Y + 3, 0)})
+                                            Member(s, "ButtonOK").PerformClick()
+                                        End Sub)
+        MyDialog.BeginInvoke(Sub()
+                                 Member(MyDialog, "ButtonSelectUserGroup").PerformClick()
+                                 Member(MyDialog, "ButtonOK").PerformClick()
+                             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheRepositoryConnectsWithTheReadmeLoginAsAnAdministratorAndRefusesAWrongPassword()
+        Assert.Null(Connect("wrong"))
+        Dim MyNode As TreeNode = Connect("PowerPanels1")
+        Dim MyRepository As PowerPanelsRepository = CType(MyNode.Tag, PowerPanelsRepository)
+        Assert.True(MyRepository.Authenticated)
+        Assert.True(MyRepository.IsAdmin)
+    End Sub
+
+    <Fact>
+    Public Sub AReportGroupIsMadeRenamedAndDeletedFromTheExplorer()
+        Dim MyServer As TreeNode = Connect("PowerPanels1")
+        NewGroup(MyServer, "Sales " & mvarName)
+        Dim MyGroup As TreeNode = Find("Sales " & mvarName)
+        Assert.Same(MyServer, MyGroup.Parent)
+        NewGroup(MyGroup, "Monthly " & mvarName)
+        Dim MyChild As TreeNode = Find("Monthly " & mvarName)
+        Assert.Same(MyGroup, MyChild.Parent)
+
+        MenuClick(MyChild, "Rename")
+        Explorer.GetType.GetMethod("Me_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Explorer,
+            New Object() {Explorer, New NodeLabelEditEventArgs(MyChild, "Weekly " & mvarName)})
+        Dim MyRepository As PowerPanelsRepository = CType(MyServer.Tag, PowerPanelsRepository)
+        MyRepository.Refresh()
+        Assert.Equal("Weekly " & mvarName, MyRepository.ReportGroups.Cast(Of ReportGroup).Single(Function(g) g.ObjectName = "Sales " & mvarName).ReportGroups.Cast(Of ReportGroup).Single().ObjectName)
+
+        OnDialog("MessageBox", Sub(m) m.Controls.OfType(Of Button).First(Function(b) b.Text.Contains("Yes")).PerformClick())
+        MenuClick(MyGroup, "Delete")
+        Assert.Null(Find("Sales " & mvarName))
+        MyRepository.Refresh()
+        Assert.DoesNotContain(MyRepository.ReportGroups.Cast(Of ReportGroup), Function(g) g.ObjectName = "Sales " & mvarName)
+    End Sub
+
+    <Fact>
+    Public Sub APublishedReportOpensAgainFromTheExplorerAndIsSharedWithAUserGroup()
+        Dim MyServer As TreeNode = Connect("PowerPanels1")
+        NewGroup(MyServer, "Published " & mvarName)
+        Member(mvarWindow, "RSBNewDashboard").PerformClick()
+        OnDialog("FormRepositoryReport", Sub(f)
+                                              Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
+                                              OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Published " & mvarName))
+                                              f.BeginInvoke(Sub()
+                                                                Member(f, "btnSelectParent").PerformClick()
+                                                                Member(f, "ButtonOK").PerformClick()
+                                                            End Sub)
+                                          End Sub)
+        Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
+        Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
+        Assert.Contains("<", CType(MyReport.Tag, Report).Command)
+
+        MenuClick(MyReport, "Execute")
+        Wait()
+        Assert.StartsWith("Repository " & mvarName, CType(mvarWindow.CurrentDocument, Control).Text)
+
+        Dim MyServerObject As Global.PowerPanels.DBServers.CPServer = CType(MyServer.Tag, PowerPanelsRepository).Server
+        Dim MyShares As Long = CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0))
+        OnDialog("FormSelectRepositoryUserOrUserGroup", Sub(f)
+                                                             Dim MyTree As TreeView = CType(Member(f, "tvDataSources"), TreeView)
+                                                             MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Users").Checked = True
+                                                             Member(f, "ButtonOK").PerformClick()
+                                                         End Sub)
+        MenuClick(MyReport, "Share with")
+        Assert.Equal(MyShares + 1, CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub TheAdministrationWindowAddsAUserGroupAndAUserAndListsThem()
+        Dim MyServer As TreeNode = Connect("PowerPanels1")
+        Dim MyUsers As TreeView = Nothing
+        OnDialog("RepositoryAdminWindow", Sub(w)
+                                               MyUsers = CType(Member(w, "RepositoryUsersSource"), TreeView)
+                                               OnDialog("FormRepositoryUserGroup", Sub(f)
+                                                                                        Member(f, "txtDisplayName").Text = "Analysts " & mvarName
+                                                                                        Member(f, "ButtonOK").PerformClick()
+                                                                                    End Sub)
+                                               w.BeginInvoke(Sub()
+                                                                 Member(w, "RBNewUsergroup").PerformClick()
+                                                                 OnDialog("FormRepositoryUser", AddressOf NewUser)
+                                                                 Member(w, "RBNewUser").PerformClick()
+                                                                 w.Close()
+                                                             End Sub)
+                                           End Sub)
+        MenuClick(MyServer, "Settings")
+
+        Dim MyGroup As TreeNode = MyUsers.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Analysts " & mvarName)
+        Assert.Equal("jane" & mvarName, CType(MyServer.Tag, PowerPanelsRepository).UserGroups.Cast(Of UserGroup).Single(Function(g) g.ObjectName = MyGroup.Text).Users.Cast(Of User).Single().ObjectName)
+    End Sub
+
+End Class
