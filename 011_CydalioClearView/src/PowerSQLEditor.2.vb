@@ -576,6 +576,7 @@ Partial Public Class PowerSQLEditor
         Me.SPResults.Indent = 0
         Me.SPResults.Location = New System.Drawing.Point(0, 0)
         Me.SPResults.Name = "SPResults"
+        Me.SPResults.Text = "Table Results"
         Me.SPResults.Description = ""
         Me.SPResults.PanelID = "_2BF02FA-AAA1-4469-AA63-CB8057AE6B3"
         Me.SPResults.PanelPercent = New Decimal(New Integer() {0, 0, 0, 0})

@@ -15,7 +15,7 @@ Public Class RepositoryTests
     Private ReadOnly mvarName As String = Guid.NewGuid.ToString("N").Substring(0, 8)
 
     ' Runs MyAction on the first shown form whose type name holds MyTypeName, from the dialog's own message loop.
-    Private Shared Sub OnDialog(ByVal MyTypeName As String, ByVal MyAction As Action(Of Form))
+    Friend Shared Sub OnDialog(ByVal MyTypeName As String, ByVal MyAction As Action(Of Form))
         Dim MyTimer As New Timer With {.Interval = 50}
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType.Name.Contains(MyTypeName))

@@ -66,6 +66,27 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
+    Public Sub AStatementWithAnErrorShowsTheServersMessageInTheSqlEditor()
+        Dim MySource As New DataSource(SampleSource().Solution.DataSourceClient, "Sales SQL", "localhost", "SalesSample", String.Empty, DataSourceType.DS_MICROSOFT_SQL_SERVER, "admin", "PowerPanels1")
+        Dim MyType As Type = GetType(PowerPanels).Assembly.GetType("Cydalio.ClearView.PowerSQLEditor", True)
+        Dim MyMessage As String = Nothing
+        Using MyEditor As Form = CType(Activator.CreateInstance(MyType, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing,
+                                                                 New Object() {CType(mvarWindow, IPowerPanel), MySource}, Nothing), Form)
+            MyEditor.Show()
+            Dim MyText As ICSharpCode.TextEditor.TextEditorControl = CType(Member(MyEditor, "MdxEditor"), ICSharpCode.TextEditor.TextEditorControl)
+            MyText.Text = "SELECT Amount FROM Sales GROUP BY"
+            MyText.ActiveTextAreaControl.TextArea.SelectAll()
+            RepositoryTests.OnDialog("MessageBox", Sub(m)
+                                                       MyMessage = String.Join("|", m.GetType.GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(m))))
+                                                       m.Close()
+                                                   End Sub)
+            Member(MyEditor, "MenuExecute").PerformClick()
+            MyEditor.Hide()
+        End Using
+        Assert.Contains("incomplete input", MyMessage)
+    End Sub
+
+    <Fact>
     Public Sub ASavedSqlTableOpensAgainWithTheSameRows()
         Dim MySolution As Solution = SampleSource().Solution
         Dim MySource As New DataSource(MySolution.DataSourceClient, "Sales SQL", "localhost", "SalesSample", String.Empty, DataSourceType.DS_MICROSOFT_SQL_SERVER, "admin", "PowerPanels1")
