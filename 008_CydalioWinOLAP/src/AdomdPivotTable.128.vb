@@ -44,7 +44,7 @@ Partial Public Class AdomdPivotTable
             Exit Sub
         End If
 
-        Dim str As String = CStr(mvarParserBuilder)
+        Dim str As String = Me.CommandText
         Dim position As Integer
         Dim occurrence As Integer
         Dim length As Integer

@@ -20,10 +20,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>The table's own MDX: its parser builder's, else its pivot data's.</summary>
     Private Function TableMdxCommand() As String
-        Dim MyMdxCommand As String = String.Empty
-        If mvarParserBuilder IsNot Nothing Then MyMdxCommand = CStr(mvarParserBuilder)
-        If String.IsNullOrEmpty(MyMdxCommand) AndAlso mvarPivotData IsNot Nothing Then MyMdxCommand = mvarPivotData.OrginalMdx
-        Return MyMdxCommand
+        Return Me.CommandText
     End Function
 
     ''' <summary>Takes the builder (and the pivot data of its MDX), then runs it.</summary>
@@ -258,6 +255,24 @@ Partial Public Class AdomdPivotTable
         Dim MyPivotQuery As Cydalio.Solutions.PivotQuery = TryCast(MySource, Cydalio.Solutions.PivotQuery)
         If MyPivotQuery Is Nothing Then Exit Sub
         MyPivotQuery.CurrentMdx = Me.TableMdxCommand()
+        Me.SaveParameters(MyPivotQuery)
+    End Sub
+
+    ''' <summary>The table's parameters go into the query's parameters node, each in the XML form PivotParameter.BuildString writes.</summary>
+    Private Sub SaveParameters(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery)
+        Dim MyNode As System.Xml.XmlNode = MyPivotQuery.PivotParametersNode
+        If MyNode Is Nothing Then Exit Sub
+        MyNode.InnerXml = String.Concat(Me.PivotParameters.Select(Function(p) p.BuildString()))
+    End Sub
+
+    ''' <summary>The parameters a report file's query holds, read back through PivotParameter.ParserXMLNode.</summary>
+    Private Sub ParseParameters(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery)
+        Dim MyNode As System.Xml.XmlNode = MyPivotQuery.PivotParametersNode
+        If MyNode Is Nothing Then Exit Sub
+        For Each MyParameterNode As System.Xml.XmlNode In MyNode.ChildNodes
+            Dim MyParameter As New Cydalio.Solutions.PivotParameter(Me)
+            If MyParameter.ParserXMLNode(MyParameterNode) Then Me.PivotParameters.Add(MyParameter)
+        Next
     End Sub
 
     ''' <summary>Reads the layout a report file's query holds: its cube and MDX give the parser builder and the pivot data.</summary>
@@ -268,6 +283,7 @@ Partial Public Class AdomdPivotTable
         If String.IsNullOrEmpty(MyMdxCommand) Then Return False
         mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyPivotQuery.Cube)
         mvarPivotData = New Cydalio.Olap.Data.PivotData(MyPivotQuery.Cube, MyMdxCommand, False)
+        Me.ParseParameters(MyPivotQuery)
         Return True
     End Function
 

@@ -95,17 +95,19 @@ Namespace Win.OLAP
             End Set
         End Property
         ''' <summary>
-        ''' In the designer this returns empty before touching PivotParameters, so no parameter set
-        ''' is created at design time.
+        ''' The MDX the table runs, in which a parameter picks its text: its parser builder's, else its pivot data's;
+        ''' empty in the designer.
         ''' </summary>
         Public ReadOnly Property CommandText() As String Implements CS.IQueryPivot.CommandText, CS.IQuery.CommandText
             Get
                 If DesignMode Then
                     Return String.Empty
-                ElseIf PivotParameters Is Nothing Then
-                    Return String.Empty
+                ElseIf mvarParserBuilder IsNot Nothing AndAlso Not String.IsNullOrEmpty(CStr(mvarParserBuilder)) Then
+                    Return CStr(mvarParserBuilder)
+                ElseIf mvarPivotData IsNot Nothing Then
+                    Return mvarPivotData.OrginalMdx
                 Else
-                    Return PivotParameters.ToString
+                    Return String.Empty
                 End If
             End Get
         End Property

@@ -131,5 +131,26 @@ Namespace Win.OLAP.Source
             MyParameter.AvailableQuery = PVSAvailable.ParamQuery.Clone()
         End Sub
 
+        ''' <summary>
+        ''' Select: the text to substitute is picked in the query's MDX, and DialogParameterDefaultValue writes it and its
+        ''' occurrence into the form (the first commit's handler, DialogParameter.3.Other, places the popup on panels of
+        ''' another designer).
+        ''' </summary>
+        Private Sub OnButtonSelectDefaultValue(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonSelectDefaultValue.Click
+            Using MyDialog As New DialogParameterDefaultValue(Me, Me.ColorSchema)
+                MyDialog.ShowDialog(Me)
+            End Using
+        End Sub
+
+        ''' <summary>
+        ''' Accept takes a name, a prompt, the text to substitute and a numeric starting position, as the first commit's
+        ''' UpdateButtonStatus (DialogParameter.3.Other, over another designer's caption and value grids) asked.
+        ''' </summary>
+        Private Sub UpdateButtonStatus() Handles txtName.TextChanged, txtPrompt.TextChanged, txtDefaultValue.TextChanged, txtStartingPosition.TextChanged
+            If Me.mvarFirstPass Then Exit Sub
+            Me.ButtonOK.Enabled = Me.txtName.Text.Trim.Length > 0 AndAlso Me.txtPrompt.Text.Trim.Length > 0 AndAlso
+                                  Me.txtDefaultValue.Text.Trim.Length > 0 AndAlso IsNumeric(Me.txtStartingPosition.Text)
+        End Sub
+
     End Class
 End Namespace
