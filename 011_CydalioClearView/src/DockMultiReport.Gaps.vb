@@ -62,15 +62,19 @@ Partial Public Class DockMultiReport
 
     ''' <summary>
     ''' The document's grids written to an Excel file in the temporary folder, whose path is
-    ''' returned for a mail attachment.
+    ''' returned for a mail attachment; an empty string when the document has no grid.
     ''' </summary>
     Public Overrides Function GetExcelMailFile() As String
         Dim myFileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Me.Text & ".xls")
-        WriteExcelFile(False, myFileName)
+        If Not WriteExcelFile(False, myFileName) Then Return String.Empty
         Return myFileName
     End Function
 
-    Private Sub WriteExcelFile(ByVal MySelectedPanel As Boolean, ByVal MyFileName As String)
+    ''' <summary>
+    ''' Writes the grids into the file; a document without a grid panel writes nothing (False), as the first commit's
+    ''' export skipped an empty panel.
+    ''' </summary>
+    Private Function WriteExcelFile(ByVal MySelectedPanel As Boolean, ByVal MyFileName As String) As Boolean
         Dim myBook As New CVExcel
         If MySelectedPanel Then
             If Me.CurrentSheet IsNot Nothing Then SaveGridSheet(myBook, Me.CurrentSheet.CurrentPanel)
@@ -85,8 +89,10 @@ Partial Public Class DockMultiReport
                 Next
             Next
         End If
+        If myBook.Sheets.Count = 0 Then Return False
         myBook.Save(MyFileName)
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' The cells of the panel's grid (a pivot, rank trend, SQL or DAX table, or the grid a segmentation shows) on a

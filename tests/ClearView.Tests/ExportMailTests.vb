@@ -7,7 +7,8 @@ Imports Xunit
 ''' <summary>
 ''' The dashboard of a pivot and a rank analysis exported from the ribbon: Export to Excel writes each grid panel's cells
 ''' on a sheet of its own; Send as Excel hands the workbook to the mail client, whose stand-in writes the message with
-''' the workbook attached; Send native does the same with the report file once the report is saved.
+''' the workbook attached; Send native does the same with the report file once the report is saved. A document without
+''' a grid panel writes and mails nothing.
 ''' </summary>
 Public Class ExportMailTests
     Inherits DashboardWindowTests
@@ -70,6 +71,20 @@ Public Class ExportMailTests
         Finally
             File.Delete(MyMessage)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADashboardWithoutGridsExportsAndMailsNothing()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        Dim MyName As String = CType(mvarWindow.CurrentDocument, Control).Text & ".xls"
+        Dim MyMessage As String = Path.Combine(Outlook.MailItem.Folder, MyName & ".eml")
+        File.Delete(Path.Combine(Path.GetTempPath(), MyName))
+        File.Delete(MyMessage)
+        Click("RBSaveAsExcel")
+        Click("RBSendMailExcel")
+        Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), MyName)))
+        Assert.False(File.Exists(MyMessage))
     End Sub
 
 End Class
