@@ -269,8 +269,9 @@ Public MustInherit Class CVMultiReport
     End Property
 
     ''' <summary>
-    ''' Returns the first parameter with this ID across all query panels in tab order. When two
-    ''' panels hold the same ID, the one on the earlier sheet or panel wins. Nothing when no
+    ''' Returns the first parameter of this linked parameter ID (the parameter's name, as the window and the
+    ''' linked parameters dialog write it) across all query panels in tab order. When two panels hold the same
+    ''' name, the one on the earlier sheet or panel wins. Nothing when no
     ''' parameter matches.
     ''' </summary>
     Public Function GetParameter(ByVal MyID As String) As PivotParameter Implements IBaseDocument.GetParameter
@@ -294,7 +295,7 @@ Public MustInherit Class CVMultiReport
                                                 If DirectCast(MySmartPanel.Controls(0), IQuery).PivotParameters.Count > 0 Then
                                                     Dim MyItem As PivotParameter
                                                     For Each MyItem In CType(MySmartPanel.Controls(0), IQuery).PivotParameters
-                                                        If MyItem.ID.Equals(MyID) Then
+                                                        If MyItem.Name.Equals(MyID) Then
                                                             Return MyItem
                                                         End If
                                                     Next
@@ -373,7 +374,7 @@ Public MustInherit Class CVMultiReport
                                                 If DirectCast(MySmartPanel.Controls(0), IQuery).PivotParameters.Count > 0 Then
                                                     Dim MyItem As PivotParameter
                                                     For Each MyItem In CType(MySmartPanel.Controls(0), IQuery).PivotParameters
-                                                        If MyItem.ID.Equals(MyID) Then
+                                                        If MyItem.Name.Equals(MyID) Then
                                                             Return CType(MySmartPanel.Controls(0), IQuery)
                                                         End If
                                                     Next

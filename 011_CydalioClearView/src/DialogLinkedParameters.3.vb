@@ -58,8 +58,8 @@ Partial Public Class DialogLinkedParameters
 
 			mvarReferenceParameter = MyParameter
 
-			' With no active MDI child the cast yields Nothing and the dialog is left unpopulated.
-			mvarDocument = CType(Me.Owner.ActiveMdiChild, IBaseDocument)
+			' The caller's current document (the main window's documents are its docking tabs, not MDI children).
+			mvarDocument = mvarCaller.CurrentDocument
 
 			If mvarDocument Is Nothing Then Exit Sub
 

@@ -159,7 +159,8 @@ Partial Public Class DockMultiReport
 
     ''' <summary>
     ''' Each linked parameter's query, then the queries of the parameters linked to it, fetch their
-    ''' parameter values again.
+    ''' parameter values again; a parameter linked to another takes its current value (the first commit
+    ''' made the primary its parent).
     ''' </summary>
     Protected Sub ExecuteParameterObjects()
         For Each myPrimary As Cydalio.Solutions.LinkedParameter In Me.LinkedParameters
@@ -168,7 +169,9 @@ Partial Public Class DockMultiReport
             myQuery.ExecuteParameters()
             For Each myLinked As Cydalio.Solutions.LinkedParameter In myPrimary.LinkedParameters
                 Dim myLinkedQuery As Cydalio.Solutions.IQuery = Me.GetParameterQuery(myLinked.ID)
-                If myLinkedQuery IsNot Nothing Then myLinkedQuery.ExecuteParameters()
+                If myLinkedQuery Is Nothing Then Continue For
+                Me.GetParameter(myLinked.ID).CurrentValue = Me.GetParameter(myPrimary.ID).CurrentValue
+                myLinkedQuery.ExecuteParameters()
             Next
         Next
     End Sub

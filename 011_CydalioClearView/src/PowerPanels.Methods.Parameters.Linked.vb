@@ -9,9 +9,6 @@ Imports Cydalio.DB.OlapServer
 
 Partial Public Class PowerPanels
 
-' The linked parameter menus of another document model (IBaseDocument.Parameters(id), which 005's
-' documents do not hold); nothing calls InitialiseLinkedParametersMenus (README: left out).
-
   Private Sub InitialiseLinkedParametersMenus()
     Dim myDoc As IBaseDocument = CurrentDocument
     Dim myLinkedParameter As Solutions.LinkedParameter
@@ -30,7 +27,7 @@ Partial Public Class PowerPanels
     If myCreate Then
       For Each myLinkedParameter In myDoc.LinkedParameters
         ' Linked entries whose ID gives Nothing here are skipped and get no toolbar.
-        MyParam = myDoc.Parameters(myLinkedParameter.ID)
+        MyParam = myDoc.GetParameter(myLinkedParameter.ID)
         If MyParam IsNot Nothing Then
           RGLinkedParameters.Items.Add(GetParameterToolBar(MyParam, True, myLinkedParameter.LinkedParameters))
         End If

@@ -154,6 +154,7 @@ Partial Public Class PowerPanels
   Private Sub ShowParametersStrip(ByVal MySelect As Boolean)
     If Me.PivotTable Is Nothing Then Return
     InitialiseActivePanelParametersMenus(Me.PivotTable)
+    InitialiseLinkedParametersMenus()
     If MySelect Then RTParameters.Selected = True
   End Sub
 

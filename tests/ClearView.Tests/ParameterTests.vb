@@ -15,9 +15,11 @@ Imports Xunit
 Public Class ParameterTests
     Inherits SampleWindowTests
 
-    Private Function ParameterItem(ByVal MyText As String) As RibbonItem
-        Dim MyItems As IEnumerable(Of RibbonItem) = FindAll(Of C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of RibbonGroup)()).Single(Function(g) g.Name = "RGParametersList").Items.Cast(Of RibbonItem)()
-        Return MyItems.Concat(MyItems.OfType(Of RibbonToolBar)().SelectMany(Function(b) b.Items.Cast(Of RibbonItem)())).First(Function(i) i.Text = MyText)
+    ''' <summary>An item of a group of the Parameters tab, in the group, in a parameter's tool bar or in its menu.</summary>
+    Private Function ParameterItem(ByVal MyGroup As String, ByVal MyText As String) As RibbonItem
+        Dim MyItems As IEnumerable(Of RibbonItem) = FindAll(Of C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of RibbonTab)().SelectMany(Function(t) t.Groups.Cast(Of RibbonGroup)()).Single(Function(g) g.Name = MyGroup).Items.Cast(Of RibbonItem)()
+        MyItems = MyItems.Concat(MyItems.OfType(Of RibbonToolBar)().SelectMany(Function(b) b.Items.Cast(Of RibbonItem)()))
+        Return MyItems.Concat(MyItems.OfType(Of RibbonMenu)().SelectMany(Function(m) m.Items.Cast(Of RibbonItem)())).First(Function(i) i.Text = MyText)
     End Function
 
     Private Function Column(ByVal MyColumn As Integer) As String()
@@ -25,16 +27,8 @@ Public Class ParameterTests
         Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) CStr(MyTable(r, MyColumn))).ToArray()
     End Function
 
-    <Fact>
-    Public Sub AParameterPickedInTheMdxChangesThePivotAndIsSavedWithTheReport()
-        Dim MySource As DataSource = SampleSource()
-        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
-        Assert.True(MySource.Solution.DataSourceClient.RegisterDatasource(MySource, MyError))
-        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
-        Wait()
-        Assert.Equal({"Category", "Bikes", "Accessories", "Clothing"}, Column(0))
-        Assert.Equal("Sales Amount", Column(1)(0))
-
+    ''' <summary>Create on the Parameters tab, on the current pivot table: the name, its prompt and the measure picked in the MDX; True when Accept was enabled before.</summary>
+    Private Function CreateParameter(ByVal MyName As String) As Boolean
         Dim MyOkAtFirst As Boolean = True
         Dim MyPicking As Boolean = False
         Dim MyTimer As New Timer With {.Interval = 100}
@@ -53,8 +47,8 @@ Public Class ParameterTests
                                              If MyPicking Then Return
                                              MyPicking = True
                                              MyOkAtFirst = MyOk.Enabled
-                                             FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtName").Text = "Measure"
-                                             FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtPrompt").Text = "Measure shown"
+                                             FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtName").Text = MyName
+                                             FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtPrompt").Text = MyName & " shown"
                                              Dim MySelect As C1.Win.C1Input.C1Button = FindAll(Of C1.Win.C1Input.C1Button)(MyDialog).Single(Function(b) b.Name = "ButtonSelectDefaultValue")
                                              MyDialog.BeginInvoke(New MethodInvoker(AddressOf MySelect.PerformClick))
                                          Else
@@ -66,27 +60,43 @@ Public Class ParameterTests
         MyTimer.Start()
         WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBParameterCreate").PerformClick()
         MyTimer.Dispose()
+        Return MyOkAtFirst
+    End Function
+
+    ''' <summary>The "..." button of the group's parameter strip: the value typed in its dialog and taken with Enter, as the form sees it first (KeyPreview).</summary>
+    Private Sub ChangeValue(ByVal MyGroup As String, ByVal MyValue As String)
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As DialogParameterCurrentValue = Application.OpenForms.OfType(Of DialogParameterCurrentValue)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtCurrentValue").Text = MyValue
+                                     GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyDialog, {New KeyEventArgs(Keys.Enter)})
+                                 End Sub
+        MyTimer.Start()
+        CType(ParameterItem(MyGroup, "..."), RibbonButton).PerformClick()
+        MyTimer.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AParameterPickedInTheMdxChangesThePivotAndIsSavedWithTheReport()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Assert.True(MySource.Solution.DataSourceClient.RegisterDatasource(MySource, MyError))
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Assert.Equal({"Category", "Bikes", "Accessories", "Clothing"}, Column(0))
+        Assert.Equal("Sales Amount", Column(1)(0))
+
+        Dim MyOkAtFirst As Boolean = CreateParameter("Measure")
         ' Accept waits for a name, a prompt and the text to substitute.
         Assert.False(MyOkAtFirst)
         Dim MyParameter As PivotParameter = mvarWindow.PivotTable.PivotParameters.Single()
         Assert.Equal({"Measure", "[Measures].[Sales Amount]", "1"}, {MyParameter.Name, MyParameter.DefaultValue, CStr(MyParameter.StartPosition)})
 
-        ' The value is typed in the "..." dialog and taken with Enter.
-        MyTimer = New Timer With {.Interval = 100}
-        AddHandler MyTimer.Tick, Sub()
-                                     Dim MyDialog As DialogParameterCurrentValue = Application.OpenForms.OfType(Of DialogParameterCurrentValue)().FirstOrDefault(Function(f) f.Visible)
-                                     If MyDialog Is Nothing Then Return
-                                     MyTimer.Stop()
-                                     Dim MyText As TextBox = FindAll(Of TextBox)(MyDialog).Single(Function(t) t.Name = "txtCurrentValue")
-                                     MyText.Text = "[Measures].[Quantity]"
-                                     ' Enter, as the form sees it first (KeyPreview).
-                                     GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyDialog, {New KeyEventArgs(Keys.Enter)})
-                                 End Sub
-        MyTimer.Start()
-        CType(ParameterItem("..."), RibbonButton).PerformClick()
-        MyTimer.Dispose()
+        ChangeValue("RGParametersList", "[Measures].[Quantity]")
         Assert.Equal("[Measures].[Quantity]", MyParameter.CurrentValue)
-        CType(ParameterItem("View Report"), RibbonButton).PerformClick()
+        CType(ParameterItem("RGParametersList", "View Report"), RibbonButton).PerformClick()
         Wait()
         Assert.Equal({"Quantity", "68", "69", "25"}, Column(1))
 
@@ -100,9 +110,58 @@ Public Class ParameterTests
         Assert.NotSame(MyParameter, MyReopened)
         Assert.Equal({"Measure", "[Measures].[Sales Amount]", "[Measures].[Quantity]"}, {MyReopened.Name, MyReopened.DefaultValue, MyReopened.CurrentValue})
         Assert.Equal("Sales Amount", Column(1)(0))
-        CType(ParameterItem("View Report"), RibbonButton).PerformClick()
+        CType(ParameterItem("RGParametersList", "View Report"), RibbonButton).PerformClick()
         Wait()
         Assert.Equal({"Quantity", "68", "69", "25"}, Column(1))
+    End Sub
+
+    <Fact>
+    Public Sub AParameterLinkedToAnotherPanelsParameterGivesItsValueToBoth()
+        Dim MySource As DataSource = SampleSource()
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        For Each MyName As String In {"PowerPanel 1", "PowerPanel 2"}
+            Dim MyPanel As New ReportPanelType(QueryTypeEnum.MDXQuery, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"), MyName)
+            MyPanel.DataSource = MySource
+            MyGroup.ReportPanelTypes.Add(MyPanel)
+        Next
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, IExecuteDocuments).Execute(MySheets, "Test report", True)
+        Wait()
+        Dim MyPanels As List(Of Cydalio.Win.Controls.SmartPanel) = FindAll(Of Cydalio.Win.Controls.SmartPanel)(mvarWindow).Where(Function(p) p.Name.StartsWith("PowerPanel")).ToList()
+        CreateParameter("Measure")
+        ' A click on the second panel's header makes its pivot table the current one.
+        For Each MyEvent As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Cydalio.Win.Controls.CPHeaderControl).GetMethod(MyEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyPanels(1), {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        Next
+        CreateParameter("Measure 2")
+        CType(ParameterItem("RGParametersList", "Add to Linked Parameters area"), RibbonButton).PerformClick()
+
+        ' Define: the other panel's parameter is added to the linked ones.
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As DialogLinkedParameters = Application.OpenForms.OfType(Of DialogLinkedParameters)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     Dim MyTree As TreeView = FindAll(Of TreeView)(MyDialog).Single(Function(t) t.Name = "tvParameters")
+                                     ' Sheets, Sheet 1, Panels, the first panel, its parameter.
+                                     Dim MyNode As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).FirstOrDefault()
+                                     If MyNode IsNot Nothing Then GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyTree, {New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Left, 1, 0, 0)})
+                                     FindAll(Of C1.Win.C1Input.C1Button)(MyDialog).Single(Function(b) b.Name = "ButtonAdd").PerformClick()
+                                     Dim MyButtons As RibbonButton() = FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.OfType(Of RibbonButton)().ToArray()
+                                     MyButtons.First(Function(b) b.Enabled AndAlso (b.Name = "ButtonOK" OrElse b.Name = "ButtonCancel")).PerformClick()
+                                 End Sub
+        MyTimer.Start()
+        CType(ParameterItem("RGLinkedParameters", "Defined Linked Parameters..."), RibbonButton).PerformClick()
+        MyTimer.Dispose()
+
+        ChangeValue("RGLinkedParameters", "[Measures].[Quantity]")
+        CType(ParameterItem("RGLinkedParameters", "View Report"), RibbonButton).PerformClick()
+        Wait()
+        Assert.Equal({"Quantity", "Quantity"}, MyPanels.Select(Function(p) CStr(CType(p.Controls(0), Cydalio.Win.OLAP.PivotTable)(0, 1))).ToArray())
     End Sub
 
 End Class
