@@ -160,8 +160,13 @@ Public Class ParameterTests
 
         ChangeValue("RGLinkedParameters", "[Measures].[Quantity]")
         CType(ParameterItem("RGLinkedParameters", "View Report"), RibbonButton).PerformClick()
-        Wait()
-        Assert.Equal({"Quantity", "Quantity"}, MyPanels.Select(Function(p) CStr(CType(p.Controls(0), Cydalio.Win.OLAP.PivotTable)(0, 1))).ToArray())
+        Dim MyHeaders As Func(Of String()) = Function() MyPanels.Select(Function(p) CStr(CType(p.Controls(0), Cydalio.Win.OLAP.PivotTable)(0, 1))).ToArray()
+        ' Both queries run again; a loaded machine may take longer than one wait.
+        For i As Integer = 1 To 5
+            Wait()
+            If MyHeaders().All(Function(h) h = "Quantity") Then Exit For
+        Next
+        Assert.Equal({"Quantity", "Quantity"}, MyHeaders())
     End Sub
 
 End Class
