@@ -279,7 +279,10 @@ Public Class CubeObjectsExplorer
             If Not myDimensionSource Is Nothing Then
                 'Add the Event Handlers with these sources
                 AddHandler myDimensionSource.PropertyChanged, AddressOf OnPivotMetaDataSource
+                AddHandler myDimensionSource.NodeMouseClick, AddressOf OnSourceNodeMouseClick
                 myDimensionSource.ImageList = CType(Me.Caller, IImageList).ImageList16
+                ' On its page first: the source shows the cube under the window's licence.
+                Me.PageDimensions.Controls.Add(myDimensionSource)
                 If MyRefresh Then
                     ' On refresh the tree is initialised against the first measure group. Without
                     ' measure groups it falls back to the parameterless overload.
@@ -291,7 +294,6 @@ Public Class CubeObjectsExplorer
                 Else
                     myDimensionSource.InitialiseControlState()
                 End If
-                Me.PageDimensions.Controls.Add(myDimensionSource)
                 DimensionSources.Add(myDimensionSource)
             End If
         Else
@@ -314,7 +316,10 @@ Public Class CubeObjectsExplorer
             myMeasureSource.Dock = DockStyle.Fill
             If Not myMeasureSource Is Nothing Then
                 AddHandler myMeasureSource.PropertyChanged, AddressOf OnPivotMetaDataSource
+                AddHandler myMeasureSource.NodeMouseClick, AddressOf OnSourceNodeMouseClick
                 myMeasureSource.ImageList = CType(Me.Caller, IImageList).ImageList16
+                ' On its page first: the source shows the cube under the window's licence.
+                Me.PageMeasures.Controls.Add(myMeasureSource)
                 If MyRefresh Then
                     If (Not MyPivotTable.MeasureGroups Is Nothing) AndAlso MyPivotTable.MeasureGroups.Count > 0 Then
                         myMeasureSource.InitialiseControlState(MyPivotTable.MeasureGroups(0))
@@ -324,7 +329,6 @@ Public Class CubeObjectsExplorer
                 Else
                     myMeasureSource.InitialiseControlState()
                 End If
-                Me.PageMeasures.Controls.Add(myMeasureSource)
                 MeasureSources.Add(myMeasureSource)
             End If
         Else
@@ -346,9 +350,10 @@ Public Class CubeObjectsExplorer
             myPropertySource.Dock = DockStyle.Fill
             If Not myPropertySource Is Nothing Then
                 AddHandler myPropertySource.PropertyChanged, AddressOf OnPivotMetaDataSource
+                AddHandler myPropertySource.NodeMouseClick, AddressOf OnSourceNodeMouseClick
                 myPropertySource.ImageList = CType(Me.Caller, IImageList).ImageList16
-                myPropertySource.InitialiseControlState()
                 Me.PageSets.Controls.Add(myPropertySource)
+                myPropertySource.InitialiseControlState()
                 NamedSetSources.Add(myPropertySource)
             End If
         Else

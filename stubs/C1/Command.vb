@@ -296,22 +296,28 @@ Namespace C1.Win.C1Command
         Public Property TabBackColor As Color
         Public Property Image As Image
 
-        ''' <summary>Shows or hides the page's tab (a hidden page leaves its tab control and keeps its place).</summary>
+        ''' <summary>Shows or hides the page's tab (a hidden page leaves its tab control and keeps its place; it waits,
+        ''' hidden, beside the tab control, so that it stays on the tab control's form as a hidden C1 page does).</summary>
         Private mOwner As TabControl
         Private mIndex As Integer
         Public Property TabVisible As Boolean
             Get
-                Return Parent IsNot Nothing
+                Return TypeOf Parent Is TabControl
             End Get
             Set(value As Boolean)
                 If value = TabVisible Then Return
                 If value Then
-                    If mOwner IsNot Nothing Then mOwner.TabPages.Insert(Math.Min(mIndex, mOwner.TabPages.Count), Me)
+                    If mOwner Is Nothing Then Return
+                    If Parent IsNot Nothing Then Parent.Controls.Remove(Me)
+                    MyBase.Visible = True
+                    mOwner.TabPages.Insert(Math.Min(mIndex, mOwner.TabPages.Count), Me)
                 Else
                     mOwner = TryCast(Parent, TabControl)
                     If mOwner IsNot Nothing Then
                         mIndex = mOwner.TabPages.IndexOf(Me)
                         mOwner.TabPages.Remove(Me)
+                        MyBase.Visible = False
+                        If mOwner.Parent IsNot Nothing Then mOwner.Parent.Controls.Add(Me)
                     End If
                 End If
             End Set

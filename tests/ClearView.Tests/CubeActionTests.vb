@@ -58,3 +58,39 @@ Public Class CubeActionTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The cube browser (the ribbon's Cube Explorer) offers Browse KPIs... on a level's menu; it opens the sample cube's KPIs
+''' in the window with their value, goal and status over all the facts.
+''' </summary>
+Public Class BrowseKPIsTests
+    Inherits CategoryPivotTests
+
+    <Fact>
+    Public Sub BrowseKPIsShowsTheCubesKPIs()
+        ExecuteCategoryPivot(True)
+        CType(DAXEditorTests.Member(mvarWindow, "RSBCubeExplorer"), C1.Win.C1Ribbon.RibbonSplitButton).PerformClick()
+        Dim MyBrowser As Cydalio.Win.OLAP.CubeObjectsSource = FindAll(Of Cydalio.Win.OLAP.CubeObjectsSource)(mvarWindow.CubeObjectsExplorer).First()
+        MyBrowser.ExpandAll()
+        Dim MyNodes As New List(Of TreeNode)
+        Dim MyWalk As Action(Of TreeNodeCollection) = Sub(c)
+                                                          For Each MyNode As TreeNode In c
+                                                              MyNodes.Add(MyNode)
+                                                              MyWalk(MyNode.Nodes)
+                                                          Next
+                                                      End Sub
+        MyWalk(MyBrowser.Nodes)
+        Dim MyLevel As TreeNode = MyNodes.First(Function(n) n.Text = "Category" AndAlso TypeOf n.Tag Is Cydalio.Connectors.Olap.Level)
+        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyBrowser, {New TreeNodeMouseClickEventArgs(MyLevel, MouseButtons.Right, 1, 3, 3)})
+        MyBrowser.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Browse KPIs...").PerformClick()
+        Wait()
+
+        Dim MyKPIs As Cydalio.Win.OLAP.KPIViewerSource = FindAll(Of Cydalio.Win.OLAP.KPIViewerSource)(mvarWindow).Single()
+        Dim MyRow = Function(MyName As String) Enumerable.Range(0, MyKPIs.Rows.Count).Single(Function(r) CStr(MyKPIs(r, 0)).Trim() = MyName)
+        ' Units sold: the Quantity of all the facts against a goal of 100; Gross margin: Sales Amount less Cost against 40% of Sales Amount.
+        Assert.Equal({"162.00", "100"}, {CStr(MyKPIs(MyRow("Units sold"), 1)), CStr(MyKPIs(MyRow("Units sold"), 2))})
+        Assert.Equal({"39,300.00", "38068.4"}, {CStr(MyKPIs(MyRow("Gross margin"), 1)), CStr(MyKPIs(MyRow("Gross margin"), 2))})
+        Assert.NotNull(MyKPIs.GetCellImage(MyRow("Gross margin"), 3))
+    End Sub
+
+End Class
