@@ -6,15 +6,15 @@ Imports Cydalio.Solutions
 Imports Xunit
 
 ''' <summary>
-''' The DAX editor a data source's New > DAX Editor... menu opens (SolutionSource): DAX typed there runs on Execute in
+''' The DAX editor the New > DAX Editor... menu of a registered cube's node opens in the Solutions explorer: DAX typed there runs on Execute in
 ''' its Data tab, and Accept shows it in the window's DAX table, evaluated by the ADOMD stand-in over the sample cube's
 ''' facts; a DAX syntax error is told in a message and loads no row.
 ''' </summary>
 Public Class DAXEditorTests
-    Inherits SampleWindowTests
+    Inherits CubeWindowTests
 
     ''' <summary>A property or field of an object (or of its base classes) by name, whatever its access.</summary>
-    Friend Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+    Friend Shared Shadows Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
         Dim MyFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
         Dim MyType As Type = MyObject.GetType()
         Do While MyType IsNot Nothing
@@ -55,16 +55,16 @@ Public Class DAXEditorTests
         If MyFailure IsNot Nothing Then Throw New InvalidOperationException("In the form shown: " & MyFailure.Message, MyFailure)
     End Sub
 
-    ''' <summary>Opens the DAX editor from the data source's menu in the Solutions explorer and acts in it.</summary>
+    ''' <summary>Registers the sample cube, opens the DAX editor from its node's New menu in the Solutions explorer and acts in it.</summary>
     Private Sub InDAXEditor(ByVal MyAction As Action(Of PowerDAXEditor))
-        Dim MySource As DataSource = SampleSource()
-        mvarWindow.Show()
-        Dim MyExplorer As SolutionSource = FindAll(Of SolutionSource)(mvarWindow).Single()
-        GetType(SolutionSource).GetMethod("PrepareContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MyExplorer, {MySource})
-        Dim MyNew As ToolStripMenuItem = CType(Member(MyExplorer, "PopupMenu"), ContextMenuStrip).Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "New")
-        Dim MyItem As ToolStripItem = MyNew.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text = "DAX Editor...")
-        WhileShown(Function(f) TypeOf f Is PowerDAXEditor, Sub(f) MyAction(CType(f, PowerDAXEditor)), AddressOf MyItem.PerformClick)
-        Wait()
+        Try
+            Dim MySource As DataSource = RegisterSampleCube()
+            Dim MyItem As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) n.Tag Is MySource), "New", "DAX Editor")
+            WhileShown(Function(f) TypeOf f Is PowerDAXEditor, Sub(f) MyAction(CType(f, PowerDAXEditor)), AddressOf MyItem.PerformClick)
+            Wait()
+        Finally
+            Unregister()
+        End Try
     End Sub
 
     Private Shared Sub Execute(ByVal MyEditor As PowerDAXEditor, ByVal MyDAX As String)
