@@ -6,13 +6,13 @@ Partial Public Class SheetSource
 
 
     ''' <summary>
-    ''' Only CVOLAPResults is acted on. Each form that implements ISmartPanel is told which panel
-    ''' changed, and other event kinds are ignored.
+    ''' CVOLAPResults and Changed (another panel made current, as OnSmartPanelChanged raises it) are acted on.
+    ''' Each form that implements ISmartPanel is told which panel changed, and other event kinds are ignored.
     ''' </summary>
     Private Sub OnSmartPanelEventHandler(ByRef MySender As SmartPanel, ByVal MyProperty As CVSmartPanelEvents, ByVal MyData As Object)
 
         Select Case MyProperty
-            Case CVSmartPanelEvents.CVOLAPResults
+            Case CVSmartPanelEvents.CVOLAPResults, CVSmartPanelEvents.Changed
                 Dim myForm As Form
                 Dim myFormCollection As FormCollection = Application.OpenForms
                 Dim myInterface As Type

@@ -133,11 +133,16 @@ Public Class ParameterTests
         Wait()
         Dim MyPanels As List(Of Cydalio.Win.Controls.SmartPanel) = FindAll(Of Cydalio.Win.Controls.SmartPanel)(mvarWindow).Where(Function(p) p.Name.StartsWith("PowerPanel")).ToList()
         CreateParameter("Measure")
-        ' A click on the second panel's header makes its pivot table the current one.
-        For Each MyEvent As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Cydalio.Win.Controls.CPHeaderControl).GetMethod(MyEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyPanels(1), {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-        Next
+        ' A click on the second panel's header makes its pivot table the current one; one on the first's, its parameter strip.
+        Dim MyClick As Action(Of Control) = Sub(p)
+                                                For Each MyEvent As String In {"OnMouseDown", "OnMouseUp"}
+                                                    GetType(Cydalio.Win.Controls.CPHeaderControl).GetMethod(MyEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                                Next
+                                            End Sub
+        MyClick(MyPanels(1))
         CreateParameter("Measure 2")
+        MyClick(MyPanels(0))
+        Assert.Equal("Measure shown", ParameterItem("RGParametersList", "...").Tag.Prompt)
         CType(ParameterItem("RGParametersList", "Add to Linked Parameters area"), RibbonButton).PerformClick()
 
         ' Define: the other panel's parameter is added to the linked ones.
@@ -147,8 +152,8 @@ Public Class ParameterTests
                                      If MyDialog Is Nothing Then Return
                                      MyTimer.Stop()
                                      Dim MyTree As TreeView = FindAll(Of TreeView)(MyDialog).Single(Function(t) t.Name = "tvParameters")
-                                     ' Sheets, Sheet 1, Panels, the first panel, its parameter.
-                                     Dim MyNode As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).FirstOrDefault()
+                                     ' Sheets, Sheet 1, Panels, each panel, its parameters: the one not marked as the reference.
+                                     Dim MyNode As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)()).FirstOrDefault(Function(n) Not n.Text.EndsWith("(Reference)"))
                                      If MyNode IsNot Nothing Then GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyTree, {New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Left, 1, 0, 0)})
                                      FindAll(Of C1.Win.C1Input.C1Button)(MyDialog).Single(Function(b) b.Name = "ButtonAdd").PerformClick()
                                      Dim MyButtons As RibbonButton() = FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.OfType(Of RibbonButton)().ToArray()
