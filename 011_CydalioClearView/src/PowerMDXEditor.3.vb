@@ -134,7 +134,9 @@ Partial Public Class PowerMDXEditor : Inherits C1RibbonForm
 
     Public Overridable ReadOnly Property Cube() As Cube
         Get
-            ' DirectCast throws if Cube is not a Cube; a Nothing cube comes back as Nothing.
+            ' The data source's cube, else the table's (an editor opened on a table has no data source). DirectCast
+            ' throws if Cube is not a Cube; a Nothing cube comes back as Nothing.
+            If mvarDataSource IsNot Nothing Then Return mvarDataSource.Cube
             Return DirectCast(Me.PivotTable.Cube, Cydalio.Connectors.Olap.Cube)
         End Get
     End Property

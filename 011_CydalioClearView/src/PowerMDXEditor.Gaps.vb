@@ -62,4 +62,17 @@ Partial Public Class PowerMDXEditor
         RBReplaceAll.Enabled = RBReplace.Enabled
     End Sub
 
+    ' Execute runs the typed MDX in the results table, which joins its panel the first time (the first commit's handler,
+    ' PowerMDXEditor.9, left out, runs a reader of another design).
+    Private Sub MenuExecute_Click(ByVal MySender As Object, ByVal e As EventArgs) Handles MenuExecute.Click
+        If String.IsNullOrEmpty(Trim(Me.MdxEditor.Text)) Then Exit Sub
+        If mvarPivotTable Is Nothing Then mvarPivotData = New PivotData(Me.Cube, Me.MdxEditor.Text, False)
+        If Me.PivotTable Is Nothing Then Exit Sub
+        If Me.PivotTable.Parent Is Nothing Then
+            Me.PivotTable.Dock = DockStyle.Fill
+            Me.SPTable.Controls.Add(Me.PivotTable)
+        End If
+        Me.PivotTable.ExecuteQuery(Me.MdxEditor.Text)
+    End Sub
+
 End Class

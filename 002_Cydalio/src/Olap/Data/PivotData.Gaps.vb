@@ -22,5 +22,16 @@ Namespace Olap.Data
             Return String.Empty
         End Function
 
+        ' The cube's measures the query's axes name, as the MDX editor's check reads them before the query runs (a
+        ' table's result later keeps the measures its cell set shows).
+        Private Sub AddNamedMeasures()
+            If mvarCube Is Nothing OrElse mvarCube.Measures Is Nothing Then Exit Sub
+            For Each MyMeasure As Connectors.Olap.Measure In mvarCube.Measures
+                If Me.SelectClause.IndexOf(MyMeasure.UniqueName, StringComparison.OrdinalIgnoreCase) >= 0 Then
+                    Me.PivotMeasures.Add(New PivotMeasure(mvarCube) With {.Name = MyMeasure.UniqueName, .Caption = MyMeasure.Caption, .FormatString = MyMeasure.FormatString})
+                End If
+            Next
+        End Sub
+
     End Class
 End Namespace

@@ -50,6 +50,7 @@ Partial Public Class PivotData
 
 		' This runs last, once every field is set, because it receives this instance.
 		PivotHelper.ParseMdxCommand(MyMdxCommand, Me, MyIsInternalQuery)
+		Me.AddNamedMeasures()
 
 	End Sub
 

@@ -1,0 +1,62 @@
+Imports System.Linq
+Imports System.Windows.Forms
+Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
+Imports Xunit
+
+''' <summary>
+''' The MDX editor from the window's New Report MDX Editor, on the sample cube registered from the Solutions explorer:
+''' typed MDX without a rows axis is refused with a message, typed MDX of two measures by country is accepted and its
+''' table shows the cube file's sums.
+''' </summary>
+Public Class MdxEditorTests
+    Inherits CubeWindowTests
+
+    Private mvarMessage As String
+
+    Private Sub Edit(ByVal MyEditor As PowerMDXEditor)
+        Dim MyText As Control = CType(Member(MyEditor, "MdxEditor"), Control)
+        Dim MyAccept As RibbonButton = CType(Member(MyEditor, "ButtonOK"), RibbonButton)
+        MyText.Text = "SELECT {[Measures].[Sales Amount] ON COLUMNS FROM [Sales]"
+        ' The refusal is a message box over the editor: its text is kept and it is closed.
+        Dim MyTimer As New Timer() With {.Interval = 50}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                     If MyBox Is Nothing Then Exit Sub
+                                     MyTimer.Dispose()
+                                     mvarMessage = CStr(Member(MyBox, "msgbox_text"))
+                                     MyBox.Close()
+                                 End Sub
+        MyTimer.Start()
+        MyAccept.PerformClick()
+        Assert.True(MyEditor.Visible)
+        MyText.Text = "SELECT {[Measures].[Sales Amount], [Measures].[Cost]} ON COLUMNS, {[Store].[Geography].[Country].MEMBERS} ON ROWS FROM [Sales]"
+        MyAccept.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TypedMdxRunsAndAnErrorIsAnswered()
+        Try
+            RegisterSampleCube()
+            Dim MyNewEditor As RibbonButton = CType(Member(mvarWindow, "RBNewReportMDXEditor"), RibbonButton)
+            WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyNewEditor.PerformClick,
+                Sub(d)
+                    Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
+                    Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName).Bounds
+                    Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                    WhenShown(Of PowerMDXEditor)(AddressOf Edit)
+                    CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Wait()
+
+            Assert.Equal("MDX is not correct.", mvarMessage)
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+            Assert.True(MyTable.Visible)
+            Dim MyCells = Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c)))))
+            Assert.Equal({"France|87,545.00|51,465.00", "Germany|7,626.00|4,406.00"}, MyCells)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+End Class
