@@ -23,9 +23,10 @@ Partial Public Class AdomdPivotTable
         Return Me.CommandText
     End Function
 
-    ''' <summary>Takes the builder (and the pivot data of its MDX), then runs it.</summary>
+    ''' <summary>Takes the builder (and the pivot data of its MDX), keeps it as the history's next step, then runs it.</summary>
     Public Overrides Sub ExecuteQuery(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder)
         Me.ParseParserBuilder(MyParserBuilder)
+        Me.OnPropertyChanged(Me, PivotTableEvents.LayoutChanged, Nothing)
         Me.ExecuteQuery()
     End Sub
 
@@ -51,6 +52,8 @@ Partial Public Class AdomdPivotTable
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractedCellSet, Nothing)
         mvarIsDisplayAvailable = MyCellSet.Axes.Count > 0
         Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionCompleted, Nothing)
+        ' A step of the history has run: the history records the table's next steps again.
+        If Not Me.IsHistoryOn Then Me.OnPropertyChanged(Me, PivotTableEvents.ResumeHistory, Nothing)
     End Sub
 
     ''' <summary>

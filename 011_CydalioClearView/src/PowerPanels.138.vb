@@ -249,5 +249,6 @@ Partial Public Class PowerPanels
         Me.RMPrint.Enabled = MyHasDocument
         Me.RMSend.Enabled = MyHasDocument
         Me.RMClose.Enabled = MyHasDocument
+        Me.SetHistoryIcons(Me.CurrentDocument)
     End Sub
 End Class
