@@ -933,8 +933,27 @@ Namespace C1.Win.C1Chart
     End Class
 
     Public Class AxisGrid
+        Inherits ChartSetting
+        Private mVisible As Boolean
         Public Property Visible As Boolean
-        Public Property Color As Color = Color.LightGray
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                Changed()
+            End Set
+        End Property
+        Private mColor As Color = Color.LightGray
+        Public Property Color As Color
+            Get
+                Return mColor
+            End Get
+            Set(value As Color)
+                mColor = value
+                Changed()
+            End Set
+        End Property
         Public Property Pattern As LinePatternEnum = LinePatternEnum.Solid
         Public Property Thickness As Integer = 1
         Public Property Spacing As Double
@@ -1215,6 +1234,9 @@ Namespace C1.Win.C1Chart
             Footer.mChart = Me
             For Each MyStyle As Style In {Header.Style, Footer.Style, Legend.Style, ChartArea.Style, Style}
                 MyStyle.mChart = Me
+            Next
+            For Each MyGrid As AxisGrid In {ChartArea.AxisX.GridMajor, ChartArea.AxisX.GridMinor, ChartArea.AxisY.GridMajor, ChartArea.AxisY.GridMinor, ChartArea.AxisY2.GridMajor, ChartArea.AxisY2.GridMinor}
+                MyGrid.mChart = Me
             Next
             DoubleBuffered = True
             SetStyle(ControlStyles.ResizeRedraw, True)

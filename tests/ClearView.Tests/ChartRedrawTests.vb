@@ -4,12 +4,12 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 Imports Xunit
 
-''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type or shows its legend.</summary>
+''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type or shows its legend or gridlines.</summary>
 Public Class ChartRedrawTests
     Inherits SampleWindowTests
 
     <Fact>
-    Public Sub ThePieAndLegendButtonsDrawTheGraphAgain()
+    Public Sub ThePieLegendAndGridlineButtonsDrawTheGraphAgain()
         Dim MySource As DataSource = SampleSource()
         ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
         Wait()
@@ -27,6 +27,12 @@ Public Class ChartRedrawTests
         WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBLegendVisible").PerformClick()
 
         Assert.True(MyGraph.Legend.Visible)
+        Assert.True(MyRedraws > 0)
+        MyRedraws = 0
+
+        WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBGridLinesAxisYMajor").PerformClick()
+
+        Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
         Assert.True(MyRedraws > 0)
     End Sub
 
