@@ -17,10 +17,10 @@ Partial Public Class SmartPanel
     Public Property Dockable As Boolean
     Public Property ImageIndex As Integer
 
-    ''' <summary>The panel's content controls, read as objects (the first is the query the panel shows).</summary>
+    ''' <summary>The panel's headers, read as items: the first shows whether the panel's query runs or failed, and its error.</summary>
     Public ReadOnly Property Items() As IList
         Get
-            Return Me.Controls
+            Return Me.CPHeaders
         End Get
     End Property
 End Class
@@ -52,4 +52,34 @@ Partial Public Class CPHeader
     Public Property Gradient As Boolean
     Public Property GradientAngle As Integer
     Public Property IsActive As Boolean
+
+    ''' <summary>The header's busy mark, set while its panel's query runs (ShowBusy).</summary>
+    Public Property IsExecuting As Boolean
+        Get
+            Return Me.ShowBusy
+        End Get
+        Set(ByVal value As Boolean)
+            Me.ShowBusy = value
+        End Set
+    End Property
+
+    ''' <summary>The header's error mark, set when its panel's query failed (ShowError).</summary>
+    Public Property HasError As Boolean
+        Get
+            Return Me.ShowError
+        End Get
+        Set(ByVal value As Boolean)
+            Me.ShowError = value
+        End Set
+    End Property
+
+    ''' <summary>The error of the panel's query, which the header's error click shows (Tag).</summary>
+    Public Property ErrorData As Object
+        Get
+            Return Me.Tag
+        End Get
+        Set(ByVal value As Object)
+            Me.Tag = value
+        End Set
+    End Property
 End Class

@@ -121,6 +121,7 @@ Partial Public Class PowerPanels
             FilterExplorer.AddPivotFilterSource(PivotTable)
         End If
         FilterExplorer.BringToFront()
+        DockingTabRight.SelectedTab = FilterExplorer
         SetPanelProgress(My.Resources.Ready, False)
         SetCursor(Cursors.Default)
 

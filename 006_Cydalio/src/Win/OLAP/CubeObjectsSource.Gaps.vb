@@ -33,8 +33,9 @@ Namespace Win.OLAP
         Public Property ShowDimensionUniqueNameAsTooltip As Boolean
 
         ''' <summary>
-        ''' The whole cube: a cube node holding its dimensions (each with its hierarchies and
-        ''' levels) and its measures. The tree stays empty without a cube or a licence.
+        ''' The cube: a cube node holding what the display mode names, its dimensions (each with its
+        ''' hierarchies and levels), its measures or its named sets; any other mode shows dimensions and
+        ''' measures. The tree stays empty without a cube or a licence.
         ''' </summary>
         Public Overridable Sub InitialiseControlState()
             If Me.DesignMode Then Exit Sub
@@ -44,12 +45,22 @@ Namespace Win.OLAP
             Me.BeginUpdate()
             NodeCube = New TreeNode(mvarCube.Name, 34, 34)
             NodeCube.Tag = mvarCube
-            For Each MyDimension As Dimension In mvarCube.Dimensions
-                If Not MyDimension.IsMeasureDimension Then NodeCube.Nodes.Add(NewDimensionNode(MyDimension))
-            Next
-            Dim MyMeasuresNode As New TreeNode("Measures", 46, 46)
-            LoadMeasureNodes(MyMeasuresNode)
-            NodeCube.Nodes.Add(MyMeasuresNode)
+            Select Case Me.DisplayMode
+                Case DimensionDisplayMode.Measures, DimensionDisplayMode.MeasuresAndKPIs
+                Case DimensionDisplayMode.NamedSets
+                    NodeNamedSets = New TreeNode("Named Sets", 92, 92)
+                    LoadNamedSetNodes(NodeNamedSets)
+                    NodeCube.Nodes.Add(NodeNamedSets)
+                Case Else
+                    For Each MyDimension As Dimension In mvarCube.Dimensions
+                        If Not MyDimension.IsMeasureDimension Then NodeCube.Nodes.Add(NewDimensionNode(MyDimension))
+                    Next
+            End Select
+            If Me.DisplayMode <> DimensionDisplayMode.Dimensions AndAlso Me.DisplayMode <> DimensionDisplayMode.NamedSets Then
+                Dim MyMeasuresNode As New TreeNode("Measures", 46, 46)
+                LoadMeasureNodes(MyMeasuresNode)
+                NodeCube.Nodes.Add(MyMeasuresNode)
+            End If
             Me.Nodes.Add(NodeCube)
             Me.EndUpdate()
         End Sub
@@ -149,6 +160,8 @@ Namespace Win.OLAP
         Protected Sub LoadNamedSetNodes(ByVal MyNode As TreeNode)
             If MyNode Is Nothing OrElse mvarCube Is Nothing Then Exit Sub
             MyNode.Nodes.Clear()
+            ' NamedSets lists the server's named sets once they are loaded, which asking for their groups does.
+            If mvarCube.ServerNamedSetGroups Is Nothing Then Exit Sub
             MyNode.Tag = mvarCube.NamedSets(False)
             For Each MyNamedSet As NamedSet In mvarCube.NamedSets(False)
                 Dim MySetNode As New TreeNode(MyNamedSet.ToString(), 92, 92)
