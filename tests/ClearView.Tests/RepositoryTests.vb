@@ -17,6 +17,7 @@ Public Class RepositoryTests
     ' Runs MyAction on the first shown form whose type name holds MyTypeName, from the dialog's own message loop.
     Friend Shared Sub OnDialog(ByVal MyTypeName As String, ByVal MyAction As Action(Of Form))
         Dim MyTimer As New Timer With {.Interval = 50}
+        mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyForm As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType.Name.Contains(MyTypeName))
                                      If MyForm Is Nothing Then Exit Sub

@@ -15,7 +15,12 @@ Public MustInherit Class SampleWindowTests
     Private ReadOnly mvarDirectory As String = Path.Combine(Path.GetTempPath(), Me.GetType.Name & Guid.NewGuid.ToString("N"))
     Protected ReadOnly mvarWindow As PowerPanels = PowerPanels.CreateInstance(New String() {}, LicenseEnum.ClearView_Professional)
 
+    ''' <summary>The dialog answers a test set up (timers waiting for a form): one a step did not open must not answer a later test's.</summary>
+    Friend Shared ReadOnly mvarAnswers As New List(Of Timer)
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        mvarAnswers.ForEach(Sub(MyTimer) MyTimer.Dispose())
+        mvarAnswers.Clear()
         mvarWindow.Hide()
         mvarWindow.Dispose()
         If Directory.Exists(mvarDirectory) Then Directory.Delete(mvarDirectory, True)

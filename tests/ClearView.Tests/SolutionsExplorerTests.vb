@@ -21,7 +21,7 @@ Public Class SolutionsExplorerTests
     ''' <summary>Answers the next form the test matches once it shows (a dialog or message box the click opens).</summary>
     Private Shared Sub WhenShown(ByVal MyMatch As Func(Of Form, Boolean), ByVal MyAnswer As Action(Of Form))
         Dim MyTimer As New Timer With {.Interval = 100}
-        mvarTimers.Add(MyTimer)
+        mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso MyMatch(f))
                                      If MyForm Is Nothing Then Return
@@ -112,12 +112,7 @@ Public Class SolutionsExplorerTests
         Return FindAll(Of C1.Win.C1Command.C1DockingTab)(mvarWindow).Single(Function(t) t.Name = "DockingTabFill")
     End Function
 
-    ''' <summary>The answers still waiting: a form a test step did not open must not be answered by a later test.</summary>
-    Private Shared ReadOnly mvarTimers As New List(Of Timer)
-
     Private Sub Unregister(ByVal MyFolder As String)
-        mvarTimers.ForEach(Sub(MyTimer) MyTimer.Dispose())
-        mvarTimers.Clear()
         Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
         Dim MySolution As Solution = mvarWindow.SolutionClient.Solutions.Item(MyFolder)
         If MySolution IsNot Nothing Then mvarWindow.SolutionClient.UnRegisterSolution(MySolution, MyError)
