@@ -170,6 +170,9 @@ Partial Public Class ReportGroup
                         Entity.Description = CType(Row.Item(3), String)
                         Entity.Command = CType(Row.Item(4), String)
                         Entity.CreationDate = CDate(Row.Item(5))
+                        ' Reports read only now already hold the new one: that one is returned.
+                        Dim MyLoaded As Report = Me.Reports.FirstOrDefault(Function(r) r.ObjectGUID.Equals(Entity.ObjectGUID))
+                        If MyLoaded IsNot Nothing Then Return MyLoaded
                         Me.Reports.Add(Entity)
                         ' Only the first returned row is used; the method returns as soon as
                         ' that row is added to Reports.

@@ -154,6 +154,7 @@ Public Class UserGroup
                                     objUser = New User(mobjGroup, CType(dt.Item(0), Guid))
                                     CType(objUser, IUser).LogonName = CStr(dt.Item(1))
                                     objUser.AdministratorStatus = CBool(dt.Item(2))
+                                    objUser.UserName = CStr(dt.Item(4))
                                     objUser.Description = CStr(dt.Item(5))
                                     objUser.Enabled = CBool(dt.Item(6))
                                     objUser.CanBeDeleted = CBool(dt.Item(7))

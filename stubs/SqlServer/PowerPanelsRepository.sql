@@ -114,7 +114,7 @@ DELETE FROM ReportPermissions WHERE UserGroupGUID = @groupGUID;
 DELETE FROM UserGroups WHERE GroupGUID = @groupGUID;
 GO
 CREATE PROCEDURE SelectUsersByUserGroupGUID AS
-SELECT UserGUID, LogonName, AdministratorStatus, SystemStatus, SystemAccount, Description, Enabled, CanBeDeleted, CanBeChanged, CreationDate
+SELECT UserGUID, LogonName, AdministratorStatus, SystemStatus, UserName, Description, Enabled, CanBeDeleted, CanBeChanged, CreationDate
   FROM Users WHERE GroupGUID = @groupGUID ORDER BY LogonName;
 GO
 CREATE PROCEDURE SelectUserByUserGUID AS

@@ -158,19 +158,24 @@ Public Class RepositoryTests
         Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
         Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
         Assert.Contains("<", CType(MyReport.Tag, Report).Command)
+        Assert.Single(MyReport.Parent.Nodes.Cast(Of TreeNode), Function(n) n.Text = MyReport.Text)
 
         MenuClick(MyReport, "Execute")
         Wait()
         Assert.StartsWith("Repository " & mvarName, CType(mvarWindow.CurrentDocument, Control).Text)
 
         Dim MyServerObject As Global.PowerPanels.DBServers.CPServer = CType(MyServer.Tag, PowerPanelsRepository).Server
+        Dim MyAdministrators As List(Of String) = Nothing
         Dim MyShares As Long = CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0))
         OnDialog("FormSelectRepositoryUserOrUserGroup", Sub(f)
                                                              Dim MyTree As TreeView = CType(Member(f, "tvDataSources"), TreeView)
+                                                             MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Expand()
+                                                             MyAdministrators = MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()
                                                              MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Users").Checked = True
                                                              Member(f, "ButtonOK").PerformClick()
                                                          End Sub)
         MenuClick(MyReport, "Share with")
+        Assert.Contains("admin", MyAdministrators)
         Assert.Equal(MyShares + 1, CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0)))
     End Sub
 
@@ -194,7 +199,7 @@ Public Class RepositoryTests
         MenuClick(MyServer, "Settings")
 
         Dim MyGroup As TreeNode = MyUsers.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Analysts " & mvarName)
-        Assert.Equal("jane" & mvarName, CType(MyServer.Tag, PowerPanelsRepository).UserGroups.Cast(Of UserGroup).Single(Function(g) g.ObjectName = MyGroup.Text).Users.Cast(Of User).Single().ObjectName)
+        Assert.Equal("jane" & mvarName, MyGroup.Nodes.Cast(Of TreeNode).Single().Text)
     End Sub
 
 End Class
