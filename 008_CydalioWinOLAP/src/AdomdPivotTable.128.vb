@@ -32,6 +32,7 @@ Partial Public Class AdomdPivotTable
 
         ' If there is still no MDX, the existing pivot data is kept.
         If Not String.IsNullOrEmpty(str) Then
+            Me.KeepPivotMeasures()
             mvarPivotData = New PivotData(MyCube, str, False)
         End If
     End Sub

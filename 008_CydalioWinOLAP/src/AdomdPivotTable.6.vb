@@ -57,7 +57,7 @@ Partial Public Class AdomdPivotTable
 
                                 PException.Value = Me.GetCellValue(IRow, IColumn)
 
-                                PException.Caption = Me.GetDataDisplay(IRow, IColumn)
+                                PException.Caption = Me.GetCellMembersCaption(IRow, IColumn)
 
                                 MyException.ExceptionCells.Add(PException)
 
@@ -83,7 +83,7 @@ Partial Public Class AdomdPivotTable
 
                             PExceptionCell.Value = Me.GetCellValue(IRow, IColumn)
 
-                            PExceptionCell.Caption = Me.GetDataDisplay(IRow, IColumn)
+                            PExceptionCell.Caption = Me.GetCellMembersCaption(IRow, IColumn)
 
                             MyException.ExceptionCells.Add(PExceptionCell)
 

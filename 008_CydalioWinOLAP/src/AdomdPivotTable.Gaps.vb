@@ -84,7 +84,35 @@ Partial Public Class AdomdPivotTable
             If MyPivotMeasure.Measure IsNot Nothing Then MyPivotMeasure.FormatString = MyPivotMeasure.Measure.FormatString
             MyMeasures.Add(MyPivotMeasure)
         Next
+        Me.RestorePivotMeasures()
     End Sub
+
+    ''' <summary>
+    ''' Each measure of the result takes the format, exceptions, data bar and icon set of the kept measure of its name, as
+    ''' the first commit's OnExecutionCompleted copied them from PivotCollection; the kept measures are then let go.
+    ''' </summary>
+    Private Sub RestorePivotMeasures()
+        For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In mvarPivotData.PivotMeasures
+            Dim MyKept As Cydalio.Olap.Data.PivotMeasure = Me.TempMeasures.Find(Function(M) M.Name = MyPivotMeasure.Name)
+            If MyKept Is Nothing OrElse MyKept Is MyPivotMeasure Then Continue For
+            MyPivotMeasure.FormatString = MyKept.FormatString
+            For Each MyPivotException As Cydalio.Olap.Data.PivotException In MyKept.PivotExceptions
+                MyPivotMeasure.PivotExceptions.Add(MyPivotException.Clone())
+            Next
+            MyPivotMeasure.PivotDataBar = MyKept.PivotDataBar.Clone(MyPivotMeasure)
+            MyPivotMeasure.PivotDataBar.BorderColor = MyKept.PivotDataBar.BorderColor
+            MyPivotMeasure.IconSetFormatting = MyKept.IconSetFormatting.Clone(MyPivotMeasure)
+        Next
+        Me.TempMeasures.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' The members of a data cell, which the conditional explorer's Highlighting page lists: its row headers' captions,
+    ''' then its column headers'.
+    ''' </summary>
+    Friend Function GetCellMembersCaption(ByVal MyRow As Integer, ByVal MyColumn As Integer) As String
+        Return String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C))).Concat(Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))))
+    End Function
 
     ''' <summary>
     ''' The pivot data's axes hold the hierarchies of the kept cell set: each cube hierarchy of an
@@ -198,6 +226,7 @@ Partial Public Class AdomdPivotTable
                 Next
             Next
             Me.DisplayExceptions()
+            Me.DisplayConditionalFormats()
             Me.DisplaySnapshotImage()
         Finally
             Me.EndUpdate()
@@ -800,6 +829,17 @@ Partial Public Class AdomdPivotTable
                 Next
             End If
             Me.SetCellImage(MyCell.Item1, MyCell.Item2, MyImage)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A query's result shows again what the Conditional Analysis tab gave each measure: a format other than its cube
+    ''' measure's, and the icons of its icon set rules.
+    ''' </summary>
+    Private Sub DisplayConditionalFormats()
+        For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In Me.PivotMeasures
+            If MyPivotMeasure.Measure IsNot Nothing AndAlso MyPivotMeasure.FormatString <> MyPivotMeasure.Measure.FormatString Then Me.DoThisOperation(PivotTableOperations.Format, MyPivotMeasure)
+            If MyPivotMeasure.IconSetFormattingDefined AndAlso MyPivotMeasure.IconSetFormatting.IconSetAppliesEnum <> Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None Then Me.DisplayIconSets(MyPivotMeasure)
         Next
     End Sub
 

@@ -48,6 +48,38 @@ Public Class ConditionalMenusTests
 
         Assert.True(mvarWindow.ConditionalExplorer.Visible)
         Assert.Equal(MyTable.Rows.Count - MyTable.Rows.Fixed + 2, mvarWindow.ConditionalExplorer.ExceptionSource.Rows.Count)
+        Assert.Contains("Bikes - Sales Amount", Enumerable.Range(2, MyTable.Rows.Count - MyTable.Rows.Fixed).Select(Function(r) CStr(mvarWindow.ConditionalExplorer.ExceptionSource(r, 1))))
+    End Sub
+
+End Class
+
+''' <summary>
+''' What the Conditional Analysis tab gave a measure stays after its pivot runs again with another layout (Pivot Swap Axis,
+''' then the history's Previous): its format and its data bars.
+''' </summary>
+Public Class ConditionalRerunTests
+    Inherits CubeWindowTests
+
+    <Fact>
+    Public Sub AFormatAndDataBarsStayWhenTheHistoryRunsThePivotAgain()
+        Try
+            DesignSamplePivot()
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+            MyTable.Select(MyTable.Rows.Fixed, MyTable.Cols.Fixed)
+            Assert.Equal("92,100.00", MyTable(MyTable.Rows.Fixed, MyTable.Cols.Fixed))
+            WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBFormat2").PerformClick()
+            WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RBDataBarsSeries").PerformClick()
+
+            For Each MyName As String In {"RBPivotSwapAxis", "RBHistoryPrevious"}
+                CType(Member(mvarWindow, MyName), RibbonButton).PerformClick()
+                Wait()
+            Next
+
+            Assert.Equal("92,100", MyTable(MyTable.Rows.Fixed, MyTable.Cols.Fixed))
+            Assert.Equal(IconSetAppliesEnum.ISA_Series, MyTable.PivotMeasures.Single(Function(m) m.Caption = "Sales Amount").PivotDataBar.Type)
+        Finally
+            Unregister()
+        End Try
     End Sub
 
 End Class

@@ -200,6 +200,7 @@ Partial   Public MustInherit Class PivotTable
                 If Not (MyFirstHistory.DataSource Is Nothing) Then
 
                     mvarDataSource = MyFirstHistory.DataSource
+                    Me.KeepPivotMeasures()
                     If Not IsNothing(mvarPivotData) Then
                         mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     Else
@@ -280,6 +281,7 @@ Partial   Public MustInherit Class PivotTable
 
 
                     mvarDataSource = MyHistory.DataSource
+                    Me.KeepPivotMeasures()
                     If Not IsNothing(mvarPivotData) Then
                         mvarPivotData = New PivotData(Me.Cube, mvarParserBuilder.DefaultMdx, True)
                     Else

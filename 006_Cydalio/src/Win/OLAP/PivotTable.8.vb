@@ -45,6 +45,7 @@ Partial Public MustInherit Class PivotTable
                     wToExecute = Not wHistory.DataSource Is Nothing
                     If wToExecute Then
                         mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
+                        Me.KeepPivotMeasures()
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
                             mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)
@@ -100,6 +101,7 @@ Partial Public MustInherit Class PivotTable
                     wToExecute = Not wHistory.DataSource Is Nothing
                     If wToExecute Then
                         mvarDataSource = CType(wHistory.DataSource, Cydalio.Solutions.DataSource)
+                        Me.KeepPivotMeasures()
                         wToExecute = Not mvarPivotData Is Nothing
                         If wToExecute Then
                             mvarPivotData = New Cydalio.Olap.Data.PivotData(Cube, mvarParserBuilder.DefaultMdx, True)

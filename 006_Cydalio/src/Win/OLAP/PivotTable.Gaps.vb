@@ -51,6 +51,14 @@ Namespace Win.OLAP
             End Get
         End Property
 
+        ' The measures of the layout shown, kept in TempMeasures before a new layout's pivot data replaces them (the history's
+        ' steps, a new query builder), as the first commit kept them in PivotCollection (008 AdomdPivotTable.35.2.Other); the
+        ' result of the new layout gives its measures their settings again (008 RestorePivotMeasures).
+        Protected Sub KeepPivotMeasures()
+            Me.TempMeasures.Clear()
+            If mvarPivotData IsNot Nothing Then Me.TempMeasures.AddRange(mvarPivotData.PivotMeasures)
+        End Sub
+
         ' The graphs drawn from this table are closed when the table has none left to redraw.
         Protected Sub CloseGraph()
             Me.PivotGraphs.Clear()
