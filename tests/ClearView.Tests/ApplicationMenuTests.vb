@@ -36,6 +36,7 @@ Public Class ApplicationMenuTests
     ''' <summary>Answers the next dialog of the type once it shows: MyAnswer fills it, then its status bar button is clicked.</summary>
     Private Shared Sub WhenShown(Of T As Form)(ByVal MyButton As String, Optional ByVal MyAnswer As Action(Of T) = Nothing)
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return

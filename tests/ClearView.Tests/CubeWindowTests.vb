@@ -49,6 +49,7 @@ Public MustInherit Class CubeWindowTests
     ''' <summary>Runs MyWork on the open form of type T once it is shown (a modal dialog a later click opens).</summary>
     Protected Sub WhenShown(Of T As Form)(ByVal MyWork As Action(Of T))
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As T = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
                                      If MyDialog Is Nothing Then Exit Sub

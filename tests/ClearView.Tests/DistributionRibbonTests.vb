@@ -128,6 +128,7 @@ Public Class DistributionRibbonTests
     Friend Shared Sub ChooseTheMeasureInItsDialog(ByVal MyButton As C1.Win.C1Ribbon.RibbonItem)
         Dim MyTicks As Integer = 0
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      MyTicks += 1
                                      Dim MyDialog As DialogSelectPivotMeasure = Application.OpenForms.OfType(Of DialogSelectPivotMeasure)().FirstOrDefault(Function(f) f.Visible)

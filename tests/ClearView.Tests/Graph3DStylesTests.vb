@@ -26,6 +26,7 @@ Public Class Graph3DStylesTests
         Dim MyRedraws As Integer = 0
         AddHandler MyGraph.Chart3D.Invalidated, Sub() MyRedraws += 1
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Color" AndAlso f.Visible)
                                      If MyDialog Is Nothing Then Return

@@ -25,6 +25,7 @@ Public Class IconSetRulesTests
         MyTable.Select(MyTable.Rows.Fixed, MyAmount)
         Dim MyMeasure As PivotMeasure = CType(MyTable.SelectedObject, PivotMeasure)
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogIconSetRules = Application.OpenForms.OfType(Of DialogIconSetRules)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return

@@ -20,6 +20,7 @@ Public Class MdxEditorTests
         MyText.Text = "SELECT {[Measures].[Sales Amount] ON COLUMNS FROM [Sales]"
         ' The refusal is a message box over the editor: its text is kept and it is closed.
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyBox As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
                                      If MyBox Is Nothing Then Exit Sub

@@ -32,6 +32,7 @@ Public Class ParameterTests
         Dim MyOkAtFirst As Boolean = True
         Dim MyPicking As Boolean = False
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyPick As DialogParameterDefaultValue = Application.OpenForms.OfType(Of DialogParameterDefaultValue)().FirstOrDefault(Function(f) f.Visible)
                                      Dim MyDialog As DialogParameter = Application.OpenForms.OfType(Of DialogParameter)().FirstOrDefault(Function(f) f.Visible)
@@ -66,6 +67,7 @@ Public Class ParameterTests
     ''' <summary>The "..." button of the group's parameter strip: the value typed in its dialog and taken with Enter, as the form sees it first (KeyPreview).</summary>
     Private Sub ChangeValue(ByVal MyGroup As String, ByVal MyValue As String)
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogParameterCurrentValue = Application.OpenForms.OfType(Of DialogParameterCurrentValue)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return
@@ -147,6 +149,7 @@ Public Class ParameterTests
 
         ' Define: the other panel's parameter is added to the linked ones.
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogLinkedParameters = Application.OpenForms.OfType(Of DialogLinkedParameters)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return

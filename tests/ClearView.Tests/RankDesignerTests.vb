@@ -35,6 +35,7 @@ Public Class RankDesignerTests
     ''' <summary>Opens the designer over the sample cube as CreateRankAnalysis does, runs MyWork in it and gives its analysis once accepted.</summary>
     Private Function Design(ByVal MySource As DataSource, ByVal MyWork As Action(Of DialogDesignRankAnalysis)) As RSData
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogDesignRankAnalysis = Application.OpenForms.OfType(Of DialogDesignRankAnalysis)().FirstOrDefault()
                                      If MyDialog Is Nothing Then Exit Sub

@@ -55,6 +55,7 @@ Public Class RankTrendRibbonTests
         Assert.Equal({"Category", "Q1 2023", "Q4 2023", "Sales Amount"}, MyButtons.Select(Function(b) b.Text).ToArray())
         Dim MyMeasures As String() = Nothing
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogDesignRankAnalysis = Application.OpenForms.OfType(Of DialogDesignRankAnalysis)().FirstOrDefault()
                                      If MyDialog Is Nothing Then Exit Sub

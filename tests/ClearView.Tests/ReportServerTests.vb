@@ -76,6 +76,7 @@ Public Class ReportServerTests
         Dim MyQueue As New Queue(Of Action(Of Form))(MySteps)
         Dim MyShown As Form = Nothing
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Visible AndAlso F.Modal)
                                      If MyForm Is Nothing OrElse MyForm Is MyShown OrElse MyQueue.Count = 0 Then Return
@@ -179,6 +180,7 @@ Public Class ReportServerTests
             End Sub})
         Dim MyDialog As Form = Nothing
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(F) F.Visible AndAlso F.Modal)
                                      If MyForm Is Nothing Then Return

@@ -39,6 +39,7 @@ Public Class SegmentationDesignerTests
     ''' <summary>Opens the designer as a data source's New Segmentation Analysis does, runs MyWork in it, and gives the segments the window runs.</summary>
     Private Function Design(ByVal MyWork As Action(Of PowerSegmentation)) As String()
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As PowerSegmentation = Application.OpenForms.OfType(Of PowerSegmentation)().FirstOrDefault()
                                      If MyDialog Is Nothing Then Exit Sub

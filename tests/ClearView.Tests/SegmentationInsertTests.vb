@@ -57,6 +57,7 @@ Public Class SegmentationInsertTests
         CType(mvarWindow, ISmartPanel).PreparePanelHeaderMenus(MyClick)
         Dim MyInsert As ToolStripMenuItem = MyClick.Header.PopupMenu.Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(i) i.DropDownItems.OfType(Of ToolStripMenuItem)()).First(Function(i) i.Text.StartsWith("Segmentation"))
         Dim MyTimer As New Timer() With {.Interval = 50}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MySelect As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogSelectDataSource" AndAlso f.Visible)
                                      If MySelect IsNot Nothing Then

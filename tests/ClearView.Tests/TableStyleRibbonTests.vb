@@ -82,6 +82,7 @@ Public Class TableStyleRibbonTests
         mvarWindow.InitialiseRibbon()
         Dim MyBold As RibbonToggleButton = StylesItem(Of RibbonToggleButton)("RGFont", "RBBold")
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As DialogSelectPivotStyle = Application.OpenForms.OfType(Of DialogSelectPivotStyle)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return
@@ -104,6 +105,7 @@ Public Class TableStyleRibbonTests
     ''' <summary>Answers the next dialog of the type that opens, once it shows.</summary>
     Private Sub WhenShown(Of T As Form)(ByVal MyAnswer As Action(Of T))
         Dim MyTimer As New Timer With {.Interval = 100}
+        SampleWindowTests.mvarAnswers.Add(MyTimer)
         AddHandler MyTimer.Tick, Sub()
                                      Dim MyDialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
                                      If MyDialog Is Nothing Then Return
