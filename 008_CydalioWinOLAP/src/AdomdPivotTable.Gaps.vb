@@ -49,6 +49,7 @@ Partial Public Class AdomdPivotTable
         mvarCellSet = MyCellSet
         Me.ExtractPivotMeasures()
         Me.ExtractPivotAxes()
+        Me.ExtractPivotFilters()
         Me.OnPropertyChanged(Me, PivotTableEvents.ExtractedCellSet, Nothing)
         mvarIsDisplayAvailable = MyCellSet.Axes.Count > 0
         Me.OnPropertyChanged(Me, PivotTableEvents.ExecutionCompleted, Nothing)
@@ -142,6 +143,27 @@ Partial Public Class AdomdPivotTable
         mvarPivotData.RowCount = If(mvarCellSet.Axes.Count > 1, mvarCellSet.Axes(1).Positions.Count, Math.Min(mvarCellSet.Axes.Count, 1))
         mvarPivotData.FixedRowCount = If(mvarCellSet.Axes.Count > 0, mvarPivotData.PivotAxes(0).PivotHierarchies.Count, 0)
         mvarPivotData.FixedColumnCount = If(mvarCellSet.Axes.Count > 1, mvarPivotData.PivotAxes(1).PivotHierarchies.Count, 0)
+    End Sub
+
+    ''' <summary>
+    ''' The pivot data's filters are the kept cell set's filter axis: the member of each hierarchy on no axis (the slicer's,
+    ''' else its default member), the user's own where it is not the hierarchy's default member. The window's filter
+    ''' explorer lists them, as the first commit's result reader (AdomdPivotTable.66, left out) did.
+    ''' </summary>
+    Private Sub ExtractPivotFilters()
+        Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
+        If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.FilterAxis Is Nothing OrElse MyCube Is Nothing Then Exit Sub
+        mvarPivotData.PivotFilters.Clear()
+        For Each MyPosition As Microsoft.AnalysisServices.AdomdClient.Position In mvarCellSet.FilterAxis.Positions
+            For Each MyMember As Microsoft.AnalysisServices.AdomdClient.Member In MyPosition.Members
+                Dim MyLevel As Cydalio.Connectors.Olap.Level = AdomdHelper.GetParentLevel(MyCube, MyMember)
+                If MyLevel Is Nothing Then Continue For
+                Dim MyFilter As New Cydalio.Olap.Data.PivotFilter(MyMember.UniqueName, MyMember.Caption, MyLevel)
+                MyFilter.Tag = AdomdHelper.GetMember(MyCube, MyMember)
+                MyFilter.IsUserDefined = Not String.IsNullOrEmpty(MyLevel.Hierarchy.DefaultMember) AndAlso MyMember.UniqueName <> MyLevel.Hierarchy.DefaultMember
+                mvarPivotData.PivotFilters.Add(MyFilter)
+            Next
+        Next
     End Sub
 
 #End Region
@@ -734,12 +756,13 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
-    ''' A filter's hierarchy (given itself, or as a filter member: the filter explorer's remove, the
-    ''' report's clear) leaves the filter axis, and the table runs again.
+    ''' A filter's hierarchy (given itself, as a filter member or as a pivot filter: the filter explorer's
+    ''' remove, the report's clear) leaves the filter axis, and the table runs again.
     ''' </summary>
     Private Sub RemoveFilter(ByVal MyObject As Object)
         Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy)
         If TypeOf MyObject Is Cydalio.OlapParser.ParserFilterMember Then MyHierarchy = CType(MyObject, Cydalio.OlapParser.ParserFilterMember).Hierarchy
+        If TypeOf MyObject Is Cydalio.Olap.Data.PivotFilter Then MyHierarchy = CType(MyObject, Cydalio.Olap.Data.PivotFilter).Heirarchy
         If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
         mvarParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
         Me.ExecuteFilterAxis()

@@ -22,7 +22,22 @@ Partial Public Class PowerMDXEditor
         If mvarPivotData IsNot Nothing Then Me.MdxEditor.Text = mvarPivotData.CurrentMdx
         Me.SetStatusBarMenus()
         Me.InitialiseRibbon()
+        If Me.Cube Is Nothing Then Exit Sub
+        mvarDimensionsSource = PlaceCubeObjects(Me.PageDimensions, DimensionDisplayMode.Dimensions)
+        mvarMeasureSource = PlaceCubeObjects(Me.PageMeasures, DimensionDisplayMode.Measures)
+        mvarNamedSetSource = PlaceCubeObjects(Me.PageSets, DimensionDisplayMode.NamedSets)
     End Sub
+
+    ' The Dimensions, Measures and Sets pages list the editor's cube, as the MDX designer's do: each browser is on its
+    ' page before it is filled, so it finds the editor's licence.
+    Private Function PlaceCubeObjects(ByVal MyPage As Cydalio.Win.Controls.CPTabPage, ByVal MyMode As DimensionDisplayMode) As DimOlapReport
+        Dim MySource As New DimOlapReport(Me.Cube, MyMode, DimensionDisplayDepth.LevelsAndMembers, DimensionUsage.Default)
+        MySource.Dock = DockStyle.Fill
+        MySource.ImageList = Me.ImageList16
+        MyPage.Controls.Add(MySource)
+        MySource.InitialiseControlState()
+        Return MySource
+    End Function
 
     ' The results table: the one the editor was opened on, else one made on the data source (008's AdomdPivotTable), with the editor's colour schema and styles.
     Public Overridable ReadOnly Property PivotTable() As PivotTable Implements IPivotTableEvents.PivotTable

@@ -14,27 +14,6 @@ Public Class CubeBrowsersTests
 
     Private mvarFound As New List(Of String)
 
-    ''' <summary>Clicks the window's button of that name and picks the registered source in the dialog it opens; MyWork runs on the form of type T that follows.</summary>
-    Private Sub OpenOnSource(Of T As Form)(ByVal MyButton As String, ByVal MyWork As Action(Of T))
-        RegisterSampleCube()
-        Dim MyNew As RibbonButton = CType(Member(mvarWindow, MyButton), RibbonButton)
-        WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyNew.PerformClick,
-            Sub(d)
-                Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
-                Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName).Bounds
-                Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
-                WhenShown(Of T)(Sub(f)
-                                    Try
-                                        MyWork(f)
-                                    Finally
-                                        f.Close()
-                                    End Try
-                                End Sub)
-                CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
-            End Sub)
-        Wait()
-    End Sub
-
     <Fact>
     Public Sub TheMdxEditorsExecuteShowsTheResultInItsTable()
         Try

@@ -58,13 +58,14 @@ Namespace Connectors.Olap
         PredefinedList = 5
         PredefinedList_Edit = 6
         PredefinedList_Clear = 7
-        ' Where the filters are shown, which 011's FilterSource lays its grid out by.
-        DisplayFiltersOnRowsAxis
-        DisplayFiltersOnColumnsAxis
-        DisplayFiltersOnSlicerAxis
-        DisplayFiltersOnOrAboveRowsAxis
-        DisplayFiltersOnOrAboveColumnsAxis
-        DisplayFiltersOnOrAboveSlicerAxis
+        ' The names 011's FilterSource lists its filters by, each the mode its case lists: every filter, the user's
+        ' only, then the user's and those of regular, attribute or parent-child hierarchies, or of the predefined list.
+        DisplayFiltersOnRowsAxis = Regular
+        DisplayFiltersOnColumnsAxis = Attribute
+        DisplayFiltersOnSlicerAxis = PredefinedList
+        DisplayFiltersOnOrAboveRowsAxis = UserDefined
+        DisplayFiltersOnOrAboveColumnsAxis = All
+        DisplayFiltersOnOrAboveSlicerAxis = ParentChild
     End Enum
 
     ''' <summary>

@@ -1,0 +1,76 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
+Imports Xunit
+
+''' <summary>
+''' On the pivot of two measures by product category designed from the window: a member's Add to Filter Area in the
+''' Cube Explorer slices the grid by it, the Filter Explorer lists that filter as the user's and a click on it takes it
+''' off again; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
+''' </summary>
+Public Class PivotFilterTests
+    Inherits CubeWindowTests
+
+    Private Function Cells() As String()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        Return Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
+    End Function
+
+    ''' <summary>The Filter Explorer's filters: caption, and whether the user set it.</summary>
+    Private Function Filters() As String()
+        Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
+        Return Enumerable.Range(0, MySource.Rows.Count).Select(Function(r) CStr(MySource(r, 0)) & "|" & CType(MySource.GetUserData(r, 0), Cydalio.Olap.Data.PivotFilter).IsUserDefined.ToString).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AFilterAddedFromTheCubeExplorerSlicesTheGridAndTheFilterExplorerTakesItOff()
+        Try
+            DesignSamplePivot()
+            Dim MyDesigned As String() = Cells()
+            Assert.Equal({"Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}, MyDesigned)
+
+            CType(Member(mvarWindow, "RSBCubeExplorer"), RibbonSplitButton).PerformClick()
+            Dim MyBrowser As Cydalio.Win.OLAP.CubeObjectsSource = FindAll(Of Cydalio.Win.OLAP.CubeObjectsSource)(mvarWindow.CubeObjectsExplorer).First()
+            MyBrowser.ExpandAll()
+            Raise(MyBrowser, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(FindNode(MyBrowser.Nodes, Function(n) n.Text = "France"), MouseButtons.Right, 1, 3, 3))
+            MyBrowser.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Add to Filter Area").DropDownItems(0).PerformClick()
+            Wait()
+            ' The French stores' facts alone: 87,545 of sales in all.
+            Assert.Equal({"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}, Cells())
+
+            CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
+            Assert.Equal({"France|True", "All|False"}, Filters())
+            Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
+            Dim MyCell As Drawing.Rectangle = MySource.GetCellRect(0, 0)
+            ' The mouse moves onto the filter, then its left button is pressed and released there.
+            For Each MyEvent As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+                Dim MyButton As MouseButtons = If(MyEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
+                GetType(Control).GetMethod(MyEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MySource, {New MouseEventArgs(MyButton, 1, MyCell.X + 2, MyCell.Y + 2, 0)})
+            Next
+            Wait()
+            Assert.Equal(MyDesigned, Cells())
+            Assert.Equal({"All|False", "All|False"}, Filters())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheMdxEditorsPagesListTheCube()
+        Dim MyFound As New List(Of String)
+        Try
+            OpenOnSource(Of PowerMDXEditor)("RBNewReportMDXEditor",
+                Sub(e)
+                    For Each MyBrowser As DimOlapReport In FindAll(Of DimOlapReport)(e)
+                        MyFound.Add(String.Join(",", {"Category", "Sales Amount", "Bike Products"}.Where(Function(s) FindNode(MyBrowser.Nodes, Function(n) n.Text = s) IsNot Nothing)))
+                    Next
+                End Sub)
+            Assert.Equal({"Category", "Sales Amount", "Bike Products"}, MyFound)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+End Class
