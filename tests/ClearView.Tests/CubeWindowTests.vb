@@ -202,11 +202,11 @@ Public MustInherit Class CubeWindowTests
         Wait()
     End Sub
 
-    ''' <summary>Removes the registered source from the personal solution, as the test found it.</summary>
+    ''' <summary>Removes the registered sources (named from mvarSourceName) from the personal solution, as the test found it.</summary>
     Protected Sub Unregister()
         Dim MyClient As DataSourceClient = PersonalSolution().DataSourceClient
         Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
-        For Each MySource As DataSource In MyClient.DataSources.Cast(Of DataSource)().Where(Function(s) s.DisplayName = mvarSourceName).ToList()
+        For Each MySource As DataSource In MyClient.DataSources.Cast(Of DataSource)().Where(Function(s) s.DisplayName.StartsWith(mvarSourceName)).ToList()
             MyClient.UnRegisterDatasource(MySource, MyError)
         Next
     End Sub

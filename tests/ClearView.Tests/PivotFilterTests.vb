@@ -1,14 +1,17 @@
+Imports System.IO
 Imports System.Linq
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports C1.Win.C1Ribbon
 Imports Cydalio.ClearView
+Imports Cydalio.Solutions
 Imports Xunit
 
 ''' <summary>
 ''' On the pivot of two measures by product category designed from the window: a member's Add to Filter Area in the
 ''' Cube Explorer slices the grid by it, the Filter Explorer lists that filter as the user's and a click on it takes it
-''' off again; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
+''' off again; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
+''' cube as it now stands; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
 ''' </summary>
 Public Class PivotFilterTests
     Inherits CubeWindowTests
@@ -54,6 +57,50 @@ Public Class PivotFilterTests
             Assert.Equal({"All|False", "All|False"}, Filters())
         Finally
             Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>Writes a copy of the sample cube file that holds only the fact rows of the products whose key starts so.</summary>
+    Private Shared Sub WriteCube(ByVal MyFile As String, ByVal MyProducts As String)
+        Dim MyCube As XDocument = XDocument.Load(Path.Combine(Path.GetDirectoryName(GetType(PowerPanels).Assembly.Location), "SampleCube.xml"))
+        MyCube.Descendants("Row").Where(Function(r) Not r.@Product.StartsWith(MyProducts)).Remove()
+        MyCube.Save(MyFile)
+    End Sub
+
+    <Fact>
+    Public Sub ChangeDataSourceAndConnectToCubeRunThePivotOnTheCubeTheyName()
+        Dim MyFile As String = Path.Combine(Path.GetTempPath(), "Bikes" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            DesignSamplePivot()
+            ' Another cube file, holding the bikes' facts alone, registered from the window as well.
+            WriteCube(MyFile, "BK-")
+            Dim MyMenu As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
+            WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyMenu.PerformClick, Sub(d) Assert.True(ConnectCube(d, MyFile, mvarSourceName & " Bikes")))
+
+            Dim MyChange As RibbonButton = CType(Member(mvarWindow, "RBChangeDataSource"), RibbonButton)
+            WithDialog(Of FormPivotChangeDataSource)(AddressOf MyChange.PerformClick,
+                Sub(f)
+                    Dim MyReplace As C1.Win.C1InputPanel.InputButton = CType(Member(f, "ButtonReplaceConnection"), C1.Win.C1InputPanel.InputButton)
+                    WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyReplace.PerformClick,
+                        Sub(d)
+                            Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
+                            Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName & " Bikes").Bounds
+                            Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                            CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                        End Sub)
+                    CType(Member(f, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Wait()
+            Assert.Equal({"Bikes|92,100.00|68"}, Cells())
+
+            ' The road bikes' facts alone now (11 rows: 39,600 of sales, 33 sold): Connect To Cube reads the cube again.
+            WriteCube(MyFile, "BK-R")
+            CType(Member(mvarWindow, "RSBConnectToCube"), RibbonSplitButton).PerformClick()
+            Wait()
+            Assert.Equal({"Bikes|39,600.00|33"}, Cells())
+        Finally
+            Unregister()
+            File.Delete(MyFile)
         End Try
     End Sub
 
