@@ -232,6 +232,7 @@ Partial Public Class PowerPanels
         Dim MyHasTable As Boolean = Me.PivotTable IsNot Nothing
         Me.RCTTable.Visible = MyHasTable
         Me.PreparePivotTableStyleMenus()
+        Me.InitialiseRowColDimensions(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph2dMenus(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable

@@ -171,7 +171,7 @@ Partial Public Class PowerPanels
         ' label but no view buttons.
         If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionViewLabel))
-            If MyPivotHierarchy.Levels.Count > 0 Then
+            If MyPivotHierarchy.PivotLevels.Count > 0 Then
                 ' Members and Pivot share a toggle group, so only one can be pressed at a time.
                 ' VisualTotals sits outside the group and toggles on its own. Only VisualTotals
                 ' has its pressed state taken from the current hierarchy.
@@ -245,14 +245,14 @@ Partial Public Class PowerPanels
                     ' The hierarchy is matched in the parser axis by its unique name. If it is
                     ' absent, both the member and set lists stay Nothing and their menus stay
                     ' disabled.
-                    MyParserHierarchy = MyParserBuilder.ColumnAxis.Hierarchies.GetHierarchy(MyPivotHierarchy.Hierarchy.UniqueName)
+                    MyParserHierarchy = MyParserBuilder.ColumnParser.ParserHierarchies(MyPivotHierarchy.Hierarchy.UniqueName)
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedMembers = MyParserBuilder.ColumnAxis.GetCalculatedMembers(MyParserHierarchy)
+                        CalculatedMembers = MyParserBuilder.ColumnParser.CalculatedMembers(MyParserHierarchy)
                     End If
                 Case PivotAxisIndex.Rows
-                    MyParserHierarchy = MyParserBuilder.RowAxis.Hierarchies.GetHierarchy(MyPivotHierarchy.Hierarchy.UniqueName)
+                    MyParserHierarchy = MyParserBuilder.RowParser.ParserHierarchies(MyPivotHierarchy.Hierarchy.UniqueName)
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedMembers = MyParserBuilder.RowAxis.GetCalculatedMembers(MyParserHierarchy)
+                        CalculatedMembers = MyParserBuilder.RowParser.CalculatedMembers(MyParserHierarchy)
                     End If
             End Select
         End If
@@ -303,11 +303,11 @@ Partial Public Class PowerPanels
             Select Case MyPivotAxisIndex
                 Case PivotAxisIndex.Data, PivotAxisIndex.Columns
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedSets = MyParserBuilder.ColumnAxis.GetCalculatedSets(MyParserHierarchy)
+                        CalculatedSets = MyParserBuilder.ColumnParser.CalculatedSets(MyParserHierarchy)
                     End If
                 Case PivotAxisIndex.Rows
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedSets = MyParserBuilder.RowAxis.GetCalculatedSets(MyParserHierarchy)
+                        CalculatedSets = MyParserBuilder.RowParser.CalculatedSets(MyParserHierarchy)
                     End If
             End Select
         End If
@@ -410,13 +410,13 @@ Partial Public Class PowerPanels
         If Not MyParserBuilder Is Nothing Then
             Select Case MyPivotAxisIndex
                 Case PivotAxisIndex.Data, PivotAxisIndex.Columns
-                    MyParserHierarchy = MyParserBuilder.ColumnAxis.Hierarchies.GetHierarchy(MyPivotHierarchy.Hierarchy.UniqueName)
+                    MyParserHierarchy = MyParserBuilder.ColumnParser.ParserHierarchies(MyPivotHierarchy.Hierarchy.UniqueName)
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedMembers = MyParserBuilder.ColumnAxis.GetCalculatedMembers(MyParserHierarchy)
+                        CalculatedMembers = MyParserBuilder.ColumnParser.CalculatedMembers(MyParserHierarchy)
                     End If
                     ' With a single hierarchy on the axis there is nothing to move, so even the
                     ' position label is skipped.
-                    If MyParserBuilder.ColumnAxis.Hierarchies.Count <= 1 Then
+                    If MyParserBuilder.ColumnParser.ParserHierarchies.Count <= 1 Then
                         Exit Select
                     End If
                     NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionPositionLabel))
@@ -424,8 +424,8 @@ Partial Public Class PowerPanels
                     ' match (a case-sensitive comparison). If no match is found, the index ends at
                     ' Count + 1. In that case the position label is shown with no move entries.
                     ColumnHierarchyIndex = 1
-                    ColumnHierarchyCount = MyParserBuilder.ColumnAxis.Hierarchies.Count
-                    For Each MyParserHierarchy In MyParserBuilder.ColumnAxis.Hierarchies
+                    ColumnHierarchyCount = MyParserBuilder.ColumnParser.ParserHierarchies.Count
+                    For Each MyParserHierarchy In MyParserBuilder.ColumnParser.ParserHierarchies
                         If String.Equals(MyParserHierarchy.Hierarchy.UniqueName, MyPivotHierarchy.UniqueName) Then
                             Exit For
                         End If
@@ -456,19 +456,19 @@ Partial Public Class PowerPanels
                         NewRibbonSplitButton.Items.Add(MenuReposColumnLast)
                     End If
                 Case PivotAxisIndex.Rows
-                    MyParserHierarchy = MyParserBuilder.RowAxis.Hierarchies.GetHierarchy(MyPivotHierarchy.Hierarchy.UniqueName)
+                    MyParserHierarchy = MyParserBuilder.RowParser.ParserHierarchies(MyPivotHierarchy.Hierarchy.UniqueName)
                     If Not MyParserHierarchy Is Nothing Then
-                        CalculatedMembers = MyParserBuilder.RowAxis.GetCalculatedMembers(MyParserHierarchy)
+                        CalculatedMembers = MyParserBuilder.RowParser.CalculatedMembers(MyParserHierarchy)
                     End If
-                    If MyParserBuilder.RowAxis.Hierarchies.Count <= 1 Then
+                    If MyParserBuilder.RowParser.ParserHierarchies.Count <= 1 Then
                         Exit Select
                     End If
                     ' The row position is found the same way as the column position, 1-based, with
                     ' Count + 1 meaning no match.
                     NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionPositionLabel))
                     RowHierarchyIndex = 1
-                    RowHierarchyCount = MyParserBuilder.RowAxis.Hierarchies.Count
-                    For Each MyParserHierarchy In MyParserBuilder.RowAxis.Hierarchies
+                    RowHierarchyCount = MyParserBuilder.RowParser.ParserHierarchies.Count
+                    For Each MyParserHierarchy In MyParserBuilder.RowParser.ParserHierarchies
                         If String.Equals(MyParserHierarchy.Hierarchy.UniqueName, MyPivotHierarchy.UniqueName) Then
                             Exit For
                         End If

@@ -88,10 +88,10 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        If CType(_selectedNode, Hierarchy).IsOnRows Then
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotUpperLeft, _selectedNode)
+        If Me.PivotTable.ParserBuilder IsNot Nothing AndAlso Me.PivotTable.ParserBuilder.IsItemPresent(CType(_selectedNode, Hierarchy)) = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionTopLeft, _selectedNode)
         Else
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotUpperLeft, _selectedNode)
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionTopLeft, _selectedNode)
         End If
 
     End Sub
@@ -154,10 +154,10 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        If CType(_selectedNode, Hierarchy).IsOnRows Then
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotLowerRight, _selectedNode)
+        If Me.PivotTable.ParserBuilder IsNot Nothing AndAlso Me.PivotTable.ParserBuilder.IsItemPresent(CType(_selectedNode, Hierarchy)) = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionRightBottom, _selectedNode)
         Else
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotLowerRight, _selectedNode)
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionRightBottom, _selectedNode)
         End If
 
     End Sub
@@ -222,10 +222,10 @@ Partial Public Class PowerPanels
 
         ' Hierarchies on rows move forward and all others move backward, so the same menu item
         ' shifts in opposite directions depending on the axis.
-        If CType(_selectedNode, Hierarchy).IsOnRows Then
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotForward, _selectedNode)
+        If Me.PivotTable.ParserBuilder IsNot Nothing AndAlso Me.PivotTable.ParserBuilder.IsItemPresent(CType(_selectedNode, Hierarchy)) = Cydalio.Olap.Data.PivotAxisIndex.Rows Then
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionRightBottom, _selectedNode)
         Else
-            Me.PivotTable.MovePivotTableItem(PivotTableOperations.MovePivotBackward, _selectedNode)
+            Me.PivotTable.DoThisOperation(PivotTableOperations.PositionTopLeft, _selectedNode)
         End If
 
     End Sub
@@ -261,7 +261,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        Me.PivotTable.MovePivotTableItem(PivotTableOperations.IsolateHierarchy, _senderMenu.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.IsolateHierarchy, _senderMenu.Tag)
 
     End Sub
 
@@ -295,7 +295,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        Me.PivotTable.MovePivotTableItem(PivotTableOperations.RemoveItem, _senderMenu.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.RemoveHierarchy, _senderMenu.Tag)
 
     End Sub
 
@@ -329,7 +329,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        Me.PivotTable.MovePivotTableItem(PivotTableOperations.ViewHierarchyPivot, _senderMenu.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.HierarchyView_Pivot, _senderMenu.Tag)
 
     End Sub
 
@@ -367,7 +367,7 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
 
-        Me.PivotTable.MovePivotTableItem(PivotTableOperations.ViewHierarchyMembers, _senderMenu.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.HierarchyView_Members, _senderMenu.Tag)
 
     End Sub
 

@@ -52,11 +52,11 @@ Partial Public Class PowerPanels
         ' Again an exact match, so a subclass of Hierarchy is not accepted here.
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.Hierarchy) Then Exit Sub
         ' With no active pivot table the click does nothing, and no message is shown.
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         ' Only the operation code and the tagged hierarchy are passed. The button's checked state
         ' is not read here.
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.ViewHierarchyVisualTotals, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.HierarchyView_VisualTotals, Button.Tag)
 
     End Sub
 
@@ -84,9 +84,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.Hierarchy) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CreateCalculatedMember, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedMember_Create, Button.Tag)
 
     End Sub
 
@@ -108,9 +108,9 @@ Partial Public Class PowerPanels
         ' Edit and remove act on an existing calculated member, so a button tagged with a
         ' Hierarchy is ignored here.
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.CalculatedMember) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.DoThisOperation(PivotTableOperations.CalculatedMember_Edit, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedMember_Edit, Button.Tag)
 
     End Sub
 
@@ -130,9 +130,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.CalculatedMember) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.RemoveCalculatedMember, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedMember_Remove, Button.Tag)
 
     End Sub
 
@@ -156,9 +156,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.Hierarchy) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CreateCalculatedSet, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedSet_Create, Button.Tag)
 
     End Sub
 
@@ -178,9 +178,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.CalculatedSet) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.EditCalculatedSet, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedSet_Edit, Button.Tag)
 
     End Sub
 
@@ -200,9 +200,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.CalculatedSet) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.RemoveCalculatedSet, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.CalculatedSet_Remove, Button.Tag)
 
     End Sub
 
@@ -225,9 +225,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Connectors.Olap.Hierarchy) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CreateHierarchyFunction, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.HierarchyFunction_Add, Button.Tag)
 
     End Sub
 
@@ -251,9 +251,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Parser) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CreateRowAxisFunction, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.RowAxisFunction_Add, Button.Tag)
 
     End Sub
 
@@ -276,9 +276,9 @@ Partial Public Class PowerPanels
 
         If Button.Tag Is Nothing Then Exit Sub
         If Button.Tag.GetType IsNot GetType(Parser) Then Exit Sub
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.HierarchyOperation(PivotTableOperations.CreateColumnAxisFunction, Button.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.ColumnAxisFunction_Add, Button.Tag)
 
     End Sub
 

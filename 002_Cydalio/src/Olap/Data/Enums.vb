@@ -600,6 +600,8 @@ Public Enum PivotAxisIndex
     AxisFilter = AxisIndexFilter
     AxisRow = AxisIndexRow
     AxisNone = AxisIndexUndefined
+    ' The data axis of another pivot model (011 PowerPanels.78): no built code places a hierarchy on it.
+    Data = 102
 End Enum
 
 ''' <summary>

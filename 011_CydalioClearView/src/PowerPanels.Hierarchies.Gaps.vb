@@ -1,0 +1,27 @@
+Imports Cydalio.Olap.Data
+Imports Cydalio.Win.OLAP
+
+Partial Public Class PowerPanels
+
+    ''' <summary>
+    ''' The Home tab's Pivot Data Row Axis and Column Axis groups hold a button per hierarchy of the current pivot
+    ''' table's rows and columns (GetRowColDimensionSplitButton: its view, calculated members and sets, functions,
+    ''' repository and layout menus). The first commit's InitialiseRowColDimensions (PowerPanels.77, left out) fills
+    ''' groups, a find button and measures buttons of another design.
+    ''' </summary>
+    Private Sub InitialiseRowColDimensions(ByVal MyPivotTable As PivotTable)
+        Me.RGPivotDataRowAxis.Items.Clear()
+        Me.RGPivotDataColumnAxis.Items.Clear()
+        If MyPivotTable Is Nothing OrElse MyPivotTable.PivotData Is Nothing OrElse MyPivotTable.PivotData.PivotAxes Is Nothing Then Return
+        For Each MyAxis As PivotAxis In MyPivotTable.PivotData.PivotAxes
+            Dim MyGroup As C1.Win.C1Ribbon.RibbonGroup = If(MyAxis.PivotAxisIndex = PivotAxisIndex.Rows, Me.RGPivotDataRowAxis, If(MyAxis.PivotAxisIndex = PivotAxisIndex.Columns, Me.RGPivotDataColumnAxis, Nothing))
+            If MyGroup Is Nothing Then Continue For
+            ' As the first commit's: a lone column hierarchy is passed on no axis (no layout menus).
+            Dim MyAxisIndex As PivotAxisIndex = If(MyGroup Is Me.RGPivotDataColumnAxis AndAlso MyAxis.PivotHierarchies.Count <= 1, PivotAxisIndex.None, MyAxis.PivotAxisIndex)
+            For Each MyPivotHierarchy As PivotHierarchy In MyAxis.PivotHierarchies
+                MyGroup.Items.Add(Me.GetRowColDimensionSplitButton(MyPivotHierarchy, MyAxisIndex, MyAxis.PivotHierarchies.Count, MyPivotTable.ParserBuilder))
+            Next
+        Next
+    End Sub
+
+End Class
