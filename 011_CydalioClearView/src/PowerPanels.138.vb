@@ -222,7 +222,8 @@ Partial Public Class PowerPanels
     ''' The ribbon follows the active document: the table, chart and analysis tabs show while
     ''' their object is current (the analysis tabs also with a pivot table, whose measures an
     ''' exception or distribution analysis starts from), and the save, print and close commands
-    ''' need a document; the filter explorer, while shown, lists the current table's filters.
+    ''' need a document; the filter explorer, while shown, lists the current table's filters, and the
+    ''' Report Filters group the filters of its document's tables.
     ''' PowerPanels.124 holds the ribbon update of another designer's tabs and stays out of the
     ''' build (README).
     ''' </summary>
@@ -237,6 +238,7 @@ Partial Public Class PowerPanels
         If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable
         If MyHasTable AndAlso Me.FilterExplorer.Visible Then Me.FilterExplorer.AddPivotFilterSource(Me.PivotTable)
+        Me.InitialiseReportFilters()
         Me.RCTSnapshot.Visible = MyHasTable
         Me.InitialiseSnapshotMenus()
         Me.RCTSparkline.Visible = MyHasTable

@@ -153,7 +153,7 @@ Public MustInherit Class CubeWindowTests
         Raise(MyList, "OnDragDrop", MyDrop)
     End Sub
 
-    Private Sub Design(ByVal MyDesigner As PowerMDXDesigner)
+    Protected Sub Design(ByVal MyDesigner As PowerMDXDesigner)
         Dim MyBrowsers As List(Of DimOlapReport) = FindAll(Of DimOlapReport)(MyDesigner)
         Dim MyLists As List(Of DataOlapReport) = FindAll(Of DataOlapReport)(MyDesigner)
         AddTo(MyBrowsers(1), "Sales Amount", "MenuAddToColumns", "Sales Amount")

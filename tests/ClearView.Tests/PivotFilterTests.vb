@@ -10,14 +10,15 @@ Imports Xunit
 ''' <summary>
 ''' On the pivot of two measures by product category designed from the window: a member's Add to Filter Area in the
 ''' Cube Explorer slices the grid by it, the Filter Explorer lists that filter as the user's and a click on it takes it
-''' off again; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
+''' off again; with a second pivot in the report and cascading allowed, members picked from a click on a filter slice
+''' both pivots and the Report Filters group's Remove takes them off both; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
 ''' cube as it now stands; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
 ''' </summary>
 Public Class PivotFilterTests
     Inherits CubeWindowTests
 
-    Private Function Cells() As String()
-        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+    Private Function Cells(Optional ByVal MyTable As Cydalio.Win.OLAP.PivotTable = Nothing) As String()
+        If MyTable Is Nothing Then MyTable = mvarWindow.PivotTable
         Return Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
     End Function
 
@@ -26,6 +27,16 @@ Public Class PivotFilterTests
         Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
         Return Enumerable.Range(0, MySource.Rows.Count).Select(Function(r) CStr(MySource(r, 0)) & "|" & CType(MySource.GetUserData(r, 0), Cydalio.Olap.Data.PivotFilter).IsUserDefined.ToString).ToArray()
     End Function
+
+    ''' <summary>A click on the Filter Explorer's filter of that row: the mouse moves onto it, then its left button is pressed and released there.</summary>
+    Private Sub ClickFilter(ByVal MyRow As Integer)
+        Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
+        Dim MyCell As Drawing.Rectangle = MySource.GetCellRect(MyRow, 0)
+        For Each MyEvent As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            Dim MyButton As MouseButtons = If(MyEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
+            GetType(Control).GetMethod(MyEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MySource, {New MouseEventArgs(MyButton, 1, MyCell.X + 2, MyCell.Y + 2, 0)})
+        Next
+    End Sub
 
     <Fact>
     Public Sub AFilterAddedFromTheCubeExplorerSlicesTheGridAndTheFilterExplorerTakesItOff()
@@ -45,13 +56,7 @@ Public Class PivotFilterTests
 
             CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
             Assert.Equal({"France|True", "All|False"}, Filters())
-            Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
-            Dim MyCell As Drawing.Rectangle = MySource.GetCellRect(0, 0)
-            ' The mouse moves onto the filter, then its left button is pressed and released there.
-            For Each MyEvent As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-                Dim MyButton As MouseButtons = If(MyEvent = "OnMouseMove", MouseButtons.None, MouseButtons.Left)
-                GetType(Control).GetMethod(MyEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MySource, {New MouseEventArgs(MyButton, 1, MyCell.X + 2, MyCell.Y + 2, 0)})
-            Next
+            ClickFilter(0)
             Wait()
             Assert.Equal(MyDesigned, Cells())
             Assert.Equal({"All|False", "All|False"}, Filters())
@@ -101,6 +106,67 @@ Public Class PivotFilterTests
         Finally
             Unregister()
             File.Delete(MyFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AReportFilterPickedInTheFilterExplorerSlicesEveryPivotAndTheRibbonTakesItOff()
+        Try
+            DesignSamplePivot()
+            Dim MyFirst As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+            ' A second pivot, designed alike in a new panel from its header's Insert menu (offered from the third panel on).
+            CType(Member(mvarWindow, "RBWindowNewPanel"), RibbonButton).PerformClick()
+            CType(Member(mvarWindow, "RBWindowNewPanel"), RibbonButton).PerformClick()
+            Dim MyPanel As Cydalio.Win.Controls.SmartPanel = mvarWindow.CurrentPanel
+            Dim MyClick As New Cydalio.Win.Controls.CPHeaderClickEventArgs(MyPanel.CPHeaders(0), 0, 0)
+            CType(mvarWindow, ISmartPanel).PreparePanelHeaderMenus(MyClick)
+            Dim MyInsert As ToolStripMenuItem = MyClick.Header.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Insert").DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Olap Report (By Designer)...")
+            WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyInsert.PerformClick,
+                Sub(d)
+                    Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
+                    Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName).Bounds
+                    Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                    WhenShown(Of PowerMDXDesigner)(AddressOf Design)
+                    CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Wait()
+            Dim MySecond As Cydalio.Win.OLAP.PivotTable = Assert.IsAssignableFrom(Of Cydalio.Win.OLAP.PivotTable)(MyPanel.Controls(0))
+            Assert.NotSame(MyFirst, MySecond)
+            Dim MyDesigned As String() = Cells(MyFirst)
+            Assert.Equal(MyDesigned, Cells(MySecond))
+
+            ' With cascading allowed, a click on the Store filter asks for its members and every pivot takes them.
+            Dim MyCascading As RibbonCheckBox = CType(Member(mvarWindow, "RCBWindowAllowCascading"), RibbonCheckBox)
+            MyCascading.Checked = True
+            MyCascading.PerformClick()
+            CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
+            Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
+            Dim MyStore As Integer = Enumerable.Range(0, MySource.Rows.Count).Single(Function(r) CType(MySource.GetUserData(r, 0), Cydalio.Olap.Data.PivotFilter).Heirarchy.UniqueName = "[Store].[Geography]")
+            WithDialog(Of Cydalio.Win.OLAP.Source.DialogSelectFilterMembers)(Sub() ClickFilter(MyStore),
+                Sub(d)
+                    ' The dialog opens on the filter's member (All, checked): France takes its place.
+                    Dim MyTree As TreeView = CType(Member(d, "tvAvailableMembers"), TreeView)
+                    Dim MyLevel As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Country")
+                    MyLevel.Expand()
+                    FindNode(MyTree.Nodes, Function(n) n.Checked).Checked = False
+                    MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "France").Checked = True
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Wait()
+            Dim MyFrance As String() = {"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}
+            Assert.Equal(MyFrance, Cells(MyFirst))
+            Assert.Equal(MyFrance, Cells(MySecond))
+
+            ' The Report Filters group shows the filter; its Remove takes it off every pivot.
+            Dim MyFilter As RibbonSplitButton = CType(Member(mvarWindow, "RGReportFilters"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
+            Assert.Equal("France", MyFilter.Text)
+            MyFilter.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Remove").PerformClick()
+            Wait()
+            Assert.Equal(MyDesigned, Cells(MyFirst))
+            Assert.Equal(MyDesigned, Cells(MySecond))
+            Assert.Empty(CType(Member(mvarWindow, "RGReportFilters"), RibbonGroup).Items.OfType(Of RibbonSplitButton)())
+        Finally
+            Unregister()
         End Try
     End Sub
 

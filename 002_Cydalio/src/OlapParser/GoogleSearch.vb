@@ -41,6 +41,13 @@ Public Class ParserFilterMember
         End Get
     End Property
 
+    ' The dimension of the member's hierarchy (the window's Report Filters group picks its image by it).
+    Public ReadOnly Property Dimension As Dimension
+        Get
+            Dimension = mvarParserHierarchy.Hierarchy.Dimension
+        End Get
+    End Property
+
     Public ReadOnly Property UniqueName As String
         Get
             UniqueName = mvarUniqueName

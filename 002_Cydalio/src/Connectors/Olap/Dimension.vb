@@ -429,6 +429,19 @@ Namespace Connectors.Olap
             End Get
         End Property
 
+        ' The names the window's Report Filters group picks a filter's image by: the measures dimension, a geography one.
+        Public ReadOnly Property IsMeasures() As Boolean
+            Get
+                Return Me.IsMeasureDimension
+            End Get
+        End Property
+
+        Public ReadOnly Property IsGeography() As Boolean
+            Get
+                Return (Me.Type = DimensionTypeEnum.Geography)
+            End Get
+        End Property
+
         Public Property IsVirtual() As Boolean Implements IDimension.IsVirtual
             Get
                 Dim MyProperty As OlapProperty
