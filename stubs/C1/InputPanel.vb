@@ -229,8 +229,15 @@ Namespace C1.Win.C1InputPanel
             Set(value As BreakType)
                 mBreak = value
                 Dim flow = TryCast(Control.Parent, FlowLayoutPanel)
-                If flow IsNot Nothing Then flow.SetFlowBreak(Control, value <> BreakType.None)
+                If flow IsNot Nothing Then flow.SetFlowBreak(Control, BreaksRow)
             End Set
+        End Property
+
+        ''' <summary>A row or group break puts the next item on a new row; a column break puts it in the next column of the same row.</summary>
+        Friend ReadOnly Property BreaksRow As Boolean
+            Get
+                Return mBreak = BreakType.Row OrElse mBreak = BreakType.Group
+            End Get
         End Property
 
         Public Property BreakType As BreakType
@@ -613,6 +620,8 @@ Namespace C1.Win.C1InputPanel
         Private ReadOnly mMenu As New ContextMenuStrip()
         Public Sub New()
             Items = New InputComponentCollection(AddressOf FillMenu)
+            ' as wide as what it shows, so a row of them and their inputs fits its panel
+            DirectCast(Control, Button).AutoSizeMode = AutoSizeMode.GrowAndShrink
         End Sub
         Private Sub FillMenu()
             mMenu.Items.Clear()
@@ -639,7 +648,7 @@ Namespace C1.Win.C1InputPanel
         End Sub
         Public Event ValueChanged As EventHandler
         Public Sub New()
-            MyBase.New(New NumericUpDown() With {.Maximum = Decimal.MaxValue, .Minimum = Decimal.MinValue})
+            MyBase.New(New NumericUpDown() With {.Maximum = Decimal.MaxValue, .Minimum = Decimal.MinValue, .Width = 80})
             AddHandler Box.ValueChanged, Sub(s, e) RaiseEvent ValueChanged(Me, e)
         End Sub
         Private ReadOnly Property Box As NumericUpDown
@@ -774,7 +783,7 @@ Namespace C1.Win.C1InputPanel
                 Controls.Add(it.Control)
                 ' a group header always starts on its own row
                 If TypeOf it Is InputGroupHeader AndAlso previous IsNot Nothing Then SetFlowBreak(previous.Control, True)
-                SetFlowBreak(it.Control, it.Break <> BreakType.None OrElse TypeOf it Is InputGroupHeader)
+                SetFlowBreak(it.Control, it.BreaksRow OrElse TypeOf it Is InputGroupHeader)
                 previous = it
             Next
             ApplyVisibility()
