@@ -61,7 +61,7 @@ Public Class DialogLoadGraphColorSchema
 
   Public Sub Initialise()
 
-    Dim MyPivotStyle As SolutionPivotStyle
+    Dim MySchema As SolutionGraphColorSchema
     Dim MyList As ListViewItem
 
     'Clear existing items
@@ -70,14 +70,13 @@ Public Class DialogLoadGraphColorSchema
 
     Try
 
-      If Caller.SolutionClient.SolutionPivotStyles.Count > 0 Then
+      If Caller.SolutionClient.SolutionGraphColorSchemas.Count > 0 Then
 
-        For Each MyPivotStyle In Caller.SolutionClient.SolutionPivotStyles
+        For Each MySchema In Caller.SolutionClient.SolutionGraphColorSchemas
 
-          ' The row shows the name, and the Tag keeps the style itself for the type checks and for
-          ' deletion by name.
-          MyList = Me.lvSelectedMembers.Items.Add(MyPivotStyle.Name)
-          MyList.Tag = MyPivotStyle
+          ' The row shows the name, and the Tag keeps the scheme itself for the type checks.
+          MyList = Me.lvSelectedMembers.Items.Add(MySchema.Name)
+          MyList.Tag = MySchema
 
         Next
 
@@ -111,14 +110,14 @@ Public Class DialogLoadGraphColorSchema
     End Get
   End Property
 
-  Public ReadOnly Property SolutionPivotStyle() As SolutionPivotStyle
+  Public ReadOnly Property SolutionGraphColorSchema() As SolutionGraphColorSchema
     Get
       If mvarSelectedListItem Is Nothing Then
 
       ElseIf mvarSelectedListItem.Tag Is Nothing Then
 
-      ElseIf mvarSelectedListItem.Tag.GetType Is GetType(SolutionPivotStyle) Then
-        Return CType(mvarSelectedListItem.Tag, SolutionPivotStyle)
+      ElseIf mvarSelectedListItem.Tag.GetType Is GetType(SolutionGraphColorSchema) Then
+        Return CType(mvarSelectedListItem.Tag, SolutionGraphColorSchema)
       End If
 
       Return Nothing
@@ -133,7 +132,7 @@ Public Class DialogLoadGraphColorSchema
 
     mvarDialogOk = False
     ' Hide rather than Close keeps the form alive, so the caller can still read DialogOk and
-    ' SolutionPivotStyle.
+    ' SolutionGraphColorSchema.
     Me.Hide()
 
   End Sub
@@ -150,7 +149,7 @@ Public Class DialogLoadGraphColorSchema
 
     ElseIf mvarSelectedListItem.Tag Is Nothing Then
 
-    ElseIf mvarSelectedListItem.Tag.GetType Is GetType(SolutionPivotStyle) Then
+    ElseIf mvarSelectedListItem.Tag.GetType Is GetType(SolutionGraphColorSchema) Then
       mvarDialogOk = True
       Me.Hide()
     End If
@@ -189,7 +188,7 @@ Public Class DialogLoadGraphColorSchema
   ''' <summary>
   ''' Selection is taken only from mouse-down hits, not from the ListView's own selection. Every
   ''' click clears it and disables both buttons, and they are enabled again only when the item under
-  ''' the mouse carries a SolutionPivotStyle in its Tag.
+  ''' the mouse carries a SolutionGraphColorSchema in its Tag.
   ''' </summary>
   Private Sub lvSelectedMembers_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvSelectedMembers.MouseDown
 
@@ -212,7 +211,7 @@ Public Class DialogLoadGraphColorSchema
       Exit Sub
     ElseIf mvarSelectedListItem.Tag Is Nothing Then
       Exit Sub
-    ElseIf mvarSelectedListItem.Tag.GetType IsNot GetType(SolutionPivotStyle) Then
+    ElseIf mvarSelectedListItem.Tag.GetType IsNot GetType(SolutionGraphColorSchema) Then
       Exit Sub
     End If
 
