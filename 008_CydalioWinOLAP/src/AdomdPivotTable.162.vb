@@ -36,7 +36,7 @@ Partial Public Class AdomdPivotTable
         mvarMDSource = String.Empty
 
         Select Case MyOperation
-            Case PivotTableOperations.NewCalculatedSet
+            Case PivotTableOperations.CalculatedSet_Create
                 If MyObject Is Nothing Then Exit Sub
 
                 ' GetType Is matches the exact runtime type only, so an object derived from
@@ -48,7 +48,7 @@ Partial Public Class AdomdPivotTable
                     If mvarIndex = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
 
                     mvarCalculatedSet = Nothing
-                    mvarFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, mvarHierarchy, Me.Images, Me.ColorSchema, Me)
+                    mvarFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, mvarHierarchy, Me.ImageList16, Me.ColorSchema, Me)
                     Try
                         mvarFormCalculatedSet.CalculatedSet = Nothing
                         mvarFormCalculatedSet.ShowDialog(Me)
@@ -56,7 +56,7 @@ Partial Public Class AdomdPivotTable
                         ' The set is taken only when the dialog reports members. A cancelled
                         ' or empty dialog leaves mvarCalculatedSet as Nothing and skips the
                         ' rebuild.
-                        If mvarFormCalculatedSet.HasMembers Then
+                        If mvarFormCalculatedSet.DialogOk Then
                             mvarCalculatedSet = mvarFormCalculatedSet.CalculatedSet
                         End If
                     Finally
@@ -69,30 +69,30 @@ Partial Public Class AdomdPivotTable
                         mvarParserHierarchy = Nothing
                         Select Case mvarIndex
                             Case Cydalio.Olap.Data.PivotAxisIndex.Columns
-                                mvarParserHierarchy = Me.ParserBuilder.ParserColumnHierarchies.Items(mvarHierarchy.UniqueName)
+                                mvarParserHierarchy = Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarHierarchy.UniqueName)
                                 ' The set is added by name, so the dialog must have given it
                                 ' its final name before this point.
-                                Me.ParserBuilder.ParserColumnHierarchies.AddCalculatedSet(mvarCalculatedSet.Name, True)
-                                Me.ParserBuilder.ParserColumnHierarchies.RefreshAxis(mvarIndex, False)
+                                Me.ParserBuilder.ColumnParser.AddParserObject(New ParserObject(mvarCalculatedSet), True)
+                                Me.ParserBuilder.ColumnParser.PrepareMdx(mvarIndex, False)
 
                                 ' The query text is read after RefreshAxis so that it contains
                                 ' the new set.
-                                mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                                mvarMDSource = CStr(Me.mvarParserBuilder)
                             Case Cydalio.Olap.Data.PivotAxisIndex.Rows
-                                mvarParserHierarchy = Me.ParserBuilder.ParserRowHierarchies.Items(mvarHierarchy.UniqueName)
-                                Me.ParserBuilder.ParserRowHierarchies.AddCalculatedSet(mvarCalculatedSet.Name, True)
-                                Me.ParserBuilder.ParserRowHierarchies.RefreshAxis(mvarIndex, False)
+                                mvarParserHierarchy = Me.ParserBuilder.RowParser.ParserHierarchies(mvarHierarchy.UniqueName)
+                                Me.ParserBuilder.RowParser.AddParserObject(New ParserObject(mvarCalculatedSet), True)
+                                Me.ParserBuilder.RowParser.PrepareMdx(mvarIndex, False)
 
-                                mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                                mvarMDSource = CStr(Me.mvarParserBuilder)
                         End Select
                     End If
                 End If
-            Case PivotTableOperations.EditCalculatedSet
+            Case PivotTableOperations.CalculatedSet_Edit
                 If MyObject Is Nothing Then Exit Sub
 
                 If MyObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
                     mvarOldCalculatedSet = MyObject
-                    mvarOldHierarchy = CType(MyObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                    mvarOldHierarchy = CType(MyObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                     If mvarOldHierarchy Is Nothing Then Exit Sub
 
                     mvarOldIndex = Me.GetTableAxisIndex(mvarOldHierarchy)
@@ -101,12 +101,12 @@ Partial Public Class AdomdPivotTable
                     muHasMembers = False
                     If mvarOldIndex = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
 
-                    mvarOldFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, mvarOldCalculatedSet, Me.Images, Me.ColorSchema, Me)
+                    mvarOldFormCalculatedSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, mvarOldCalculatedSet, Me.ImageList16, Me.ColorSchema, Me)
                     Try
                         mvarOldFormCalculatedSet.CalculatedSet = mvarOldCalculatedSet
                         mvarOldFormCalculatedSet.ShowDialog(Me)
 
-                        If mvarOldFormCalculatedSet.HasMembers Then
+                        If mvarOldFormCalculatedSet.DialogOk Then
                             muHasMembers = True
                         End If
                     Finally
@@ -119,24 +119,24 @@ Partial Public Class AdomdPivotTable
                         mvarOldParserHierarchy = Nothing
                         Select Case mvarOldIndex
                             Case Cydalio.Olap.Data.PivotAxisIndex.Columns
-                                mvarOldParserHierarchy = Me.ParserBuilder.ParserColumnHierarchies.Items(mvarOldHierarchy.UniqueName)
-                                Me.ParserBuilder.ParserColumnHierarchies.RefreshAxis(mvarOldIndex, True)
+                                mvarOldParserHierarchy = Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarOldHierarchy.UniqueName)
+                                Me.ParserBuilder.ColumnParser.PrepareMdx(mvarOldIndex, True)
 
-                                mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                                mvarMDSource = CStr(Me.mvarParserBuilder)
                             Case Cydalio.Olap.Data.PivotAxisIndex.Rows
-                                mvarOldParserHierarchy = Me.ParserBuilder.ParserRowHierarchies.Items(mvarOldHierarchy.UniqueName)
-                                Me.ParserBuilder.ParserRowHierarchies.RefreshAxis(mvarOldIndex, True)
+                                mvarOldParserHierarchy = Me.ParserBuilder.RowParser.ParserHierarchies(mvarOldHierarchy.UniqueName)
+                                Me.ParserBuilder.RowParser.PrepareMdx(mvarOldIndex, True)
 
-                                mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                                mvarMDSource = CStr(Me.mvarParserBuilder)
                         End Select
                     End If
                 End If
-            Case PivotTableOperations.RemoveCalculatedSet
+            Case PivotTableOperations.CalculatedSet_Remove
                 If MyObject Is Nothing Then Exit Sub
 
                 If MyObject.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedSet) Then
                     mvarRemoveCalculatedSet = MyObject
-                    mvarRemoveHierarchy = CType(MyObject, Cydalio.Connectors.Olap.CalculatedSet).Hierarchy
+                    mvarRemoveHierarchy = CType(MyObject, Cydalio.Connectors.Olap.CalculatedSet).Heirarchy
                     If mvarRemoveHierarchy Is Nothing Then Exit Sub
 
                     ' There is no None check here. A hierarchy off both axes matches no Case,
@@ -145,19 +145,19 @@ Partial Public Class AdomdPivotTable
                     mvarRemoveParserHierarchy = Nothing
                     Select Case mvarRemoveIndex
                         Case Cydalio.Olap.Data.PivotAxisIndex.Columns
-                            mvarRemoveParserHierarchy = Me.ParserBuilder.ParserColumnHierarchies.Items(mvarRemoveHierarchy.UniqueName)
+                            mvarRemoveParserHierarchy = Me.ParserBuilder.ColumnParser.ParserHierarchies(mvarRemoveHierarchy.UniqueName)
                             ' Removal happens before the refresh, so the regenerated text no
                             ' longer refers to the set.
-                            Me.ParserBuilder.ParserColumnHierarchies.RemoveCalculatedSet(mvarRemoveCalculatedSet)
-                            Me.ParserBuilder.ParserColumnHierarchies.RefreshAxis(mvarRemoveIndex, True)
+                            Me.ParserBuilder.ColumnParser.RemoveCalculatedSet(mvarRemoveCalculatedSet)
+                            Me.ParserBuilder.ColumnParser.PrepareMdx(mvarRemoveIndex, True)
 
-                            mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                            mvarMDSource = CStr(Me.mvarParserBuilder)
                         Case Cydalio.Olap.Data.PivotAxisIndex.Rows
-                            mvarRemoveParserHierarchy = Me.ParserBuilder.ParserRowHierarchies.Items(mvarRemoveHierarchy.UniqueName)
-                            Me.ParserBuilder.ParserRowHierarchies.RemoveCalculatedSet(mvarRemoveCalculatedSet)
-                            Me.ParserBuilder.ParserRowHierarchies.RefreshAxis(mvarRemoveIndex, True)
+                            mvarRemoveParserHierarchy = Me.ParserBuilder.RowParser.ParserHierarchies(mvarRemoveHierarchy.UniqueName)
+                            Me.ParserBuilder.RowParser.RemoveCalculatedSet(mvarRemoveCalculatedSet)
+                            Me.ParserBuilder.RowParser.PrepareMdx(mvarRemoveIndex, True)
 
-                            mvarMDSource = Me.mvarParserBuilder.GetQueryText()
+                            mvarMDSource = CStr(Me.mvarParserBuilder)
                     End Select
                 End If
         End Select
@@ -166,26 +166,6 @@ Partial Public Class AdomdPivotTable
         ' the current result is kept.
         If Not String.IsNullOrEmpty(mvarMDSource) Then
             Me.ExecuteQuery(mvarMDSource, False)
-        End If
-    End Sub
-
-    Private Sub OnEditCalculatedMember(ByVal MySender As Object, ByVal e As System.EventArgs)
-        Dim mvarMenuItem As ToolStripMenuItem
-
-        ' With implicit conversion, a sender that is not a ToolStripMenuItem throws here. The
-        ' Nothing check only catches a null sender.
-        mvarMenuItem = MySender
-        If mvarMenuItem Is Nothing Then Exit Sub
-
-        If mvarMenuItem.Tag Is Nothing Then
-            Exit Sub
-        Else
-            ' The Tag must be exactly a CalculatedMember. Subtypes and other tags are ignored.
-            If Not mvarMenuItem.Tag.GetType Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
-                Exit Sub
-            Else
-                Me.DoMemberSetOperation(PivotTableOperations.EditCalculatedMember, mvarMenuItem.Tag)
-            End If
         End If
     End Sub
 

@@ -541,7 +541,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
-    ''' distribution analysis is run over the grid or taken off it, a calculated member is created, edited or
+    ''' distribution analysis is run over the grid or taken off it, a calculated member or set is created, edited or
     ''' removed on its axis; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
@@ -588,6 +588,8 @@ Partial Public Class AdomdPivotTable
                 Me.CreateException(TryCast(MyObject, Cydalio.Olap.Data.PivotMeasure))
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
+            Case PivotTableOperations.CalculatedSet_Create, PivotTableOperations.CalculatedSet_Edit, PivotTableOperations.CalculatedSet_Remove
+                Me.DoCalculatedSetOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
             Case PivotTableOperations.ReplaceFilter

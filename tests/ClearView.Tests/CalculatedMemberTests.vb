@@ -25,21 +25,23 @@ Public Class CalculatedMemberTests
         Return CType(MyItem, RibbonMenu).Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = MySubItem)
     End Function
 
-    ''' <summary>Fills the calculated member dialog; with no name OK is answered with the dialog's warning, which is closed.</summary>
-    Private Shared Sub FillMember(ByVal MyDialog As DialogPivotCalculatedMember, ByVal MyName As String, ByVal MyFormula As String)
+    ''' <summary>
+    ''' Fills the calculated member or set dialog (its name, its formula) and clicks OK; what is left empty is answered
+    ''' with the dialog's warning, which is closed, and then given (MyName, MyFormula).
+    ''' </summary>
+    Private Shared Sub Fill(ByVal MyDialog As Form, ByVal MyName As String, ByVal MyFormula As String, ByVal MyEmpty As String, ByVal MyWarning As String)
+        DialogItem(MyDialog, "TextBoxMemberName").Text = If(MyEmpty = "name", "", MyName)
+        CType(Member(MyDialog, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand = If(MyEmpty = "formula", "", MyFormula)
+        Dim MyShown As String = Nothing
+        DAXEditorTests.WhileShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                                  Sub(f)
+                                      MyShown = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                                      f.Close()
+                                  End Sub, AddressOf StatusButton(MyDialog, "ButtonOK").PerformClick)
+        Assert.Equal(MyWarning, MyShown)
+        Assert.True(MyDialog.Visible)
         DialogItem(MyDialog, "TextBoxMemberName").Text = MyName
         CType(Member(MyDialog, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand = MyFormula
-        Dim MyWarning As String = Nothing
-        If String.IsNullOrEmpty(MyName) Then
-            DAXEditorTests.WhileShown(Function(f) f.GetType().Name = "MessageBoxForm",
-                                      Sub(f)
-                                          MyWarning = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
-                                          f.Close()
-                                      End Sub, AddressOf StatusButton(MyDialog, "ButtonOK").PerformClick)
-            Assert.Equal("Enter a valid name for the calculated member.", MyWarning)
-            Assert.True(MyDialog.Visible)
-            DialogItem(MyDialog, "TextBoxMemberName").Text = "Double Sales"
-        End If
         StatusButton(MyDialog, "ButtonOK").PerformClick()
     End Sub
 
@@ -48,10 +50,28 @@ Public Class CalculatedMemberTests
         Try
             DesignSamplePivot()
             Dim MyNew As RibbonItem = HierarchyItem("RGPivotDataColumnAxis", "Measures", "Calculated Measures", "New...")
-            WithDialog(Of DialogPivotCalculatedMember)(AddressOf MyNew.PerformClick, Sub(d) FillMember(d, "", "[Measures].[Sales Amount] * 2"))
+            WithDialog(Of DialogPivotCalculatedMember)(AddressOf MyNew.PerformClick, Sub(d) Fill(d, "Double Sales", "[Measures].[Sales Amount] * 2", "name", "Enter a valid name for the calculated member."))
             Wait()
             Assert.Contains("Double Sales", Cells()(0))
             Assert.Contains("Bikes|92,100.00|68|184,200.00", Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ANewCalculatedSetTakesItsRowsAndIsRemovedAgain()
+        Try
+            DesignSamplePivot()
+            Dim MyFirst As String() = Cells()
+            Dim MyNew As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Set", "New...")
+            WithDialog(Of FormCalculatedSet)(AddressOf MyNew.PerformClick, Sub(d) Fill(d, "Top Two", "TopCount([Product].[Product].[Category].Members, 2, [Measures].[Sales Amount])", "formula", "Formula cannot be empty"))
+            Wait()
+            ' the categories, then the set's two best sellers, as the query's WITH SET gives them
+            Assert.Equal(MyFirst.Concat({"Bikes|92,100.00|68", "Accessories|1,821.00|69"}), Cells())
+            HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Set", "Remove", "Top Two").PerformClick()
+            Wait()
+            Assert.Equal(MyFirst, Cells())
         Finally
             Unregister()
         End Try

@@ -108,7 +108,7 @@ Partial Public Class Parser
                 Case ParserObjectEnum.CalculatedSet
                     MyParserObjectType = ParserObjectEnum.CalculatedSet
                     If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(CalculatedSet) Then
-                        MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).Expression
+                        MyFunction = CType(MyParserObject.ServerObject, CalculatedSet).WithMemberExpression
                         IsMemberVisible = CType(MyParserObject.ServerObject, CalculatedSet).Visible
                     End If
                 Case ParserObjectEnum.CVRangeMember
