@@ -222,8 +222,8 @@ Partial Public Class PowerPanels
     ''' The ribbon follows the active document: the table, chart and analysis tabs show while
     ''' their object is current (the analysis tabs also with a pivot table, whose measures an
     ''' exception or distribution analysis starts from), and the save, print and close commands
-    ''' need a document; the filter explorer, while shown, lists the current table's filters, and the
-    ''' Report Filters group the filters of its document's tables.
+    ''' need a document; the Pivot Data Filter Axis group and the filter explorer, while shown, list
+    ''' the current table's filters, and the Report Filters group the filters of its document's tables.
     ''' PowerPanels.124 holds the ribbon update of another designer's tabs and stays out of the
     ''' build (README).
     ''' </summary>
@@ -234,6 +234,8 @@ Partial Public Class PowerPanels
         Me.RCTTable.Visible = MyHasTable
         Me.PreparePivotTableStyleMenus()
         Me.InitialiseRowColDimensions(Me.PivotTable)
+        Me.RGPivotDataFilterAxis.Items.Clear()
+        Me.InitialiseFilterMenus(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph2dMenus(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable

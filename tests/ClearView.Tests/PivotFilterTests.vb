@@ -9,8 +9,8 @@ Imports Xunit
 
 ''' <summary>
 ''' On the pivot of two measures by product category designed from the window: a member's Add to Filter Area in the
-''' Cube Explorer slices the grid by it, the Filter Explorer lists that filter as the user's and a click on it takes it
-''' off again; with a second pivot in the report and cascading allowed, members picked from a click on a filter slice
+''' Cube Explorer slices the grid by it, the Pivot Data Filter Axis group's Organize Members puts another in its place,
+''' the Filter Explorer lists that filter as the user's and a click on it takes it off again; with a second pivot in the report and cascading allowed, members picked from a click on a filter slice
 ''' both pivots and the Report Filters group's Remove takes them off both; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
 ''' cube as it now stands; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
 ''' </summary>
@@ -38,8 +38,22 @@ Public Class PivotFilterTests
         Next
     End Sub
 
+    ''' <summary>In the filter members dialog, the country of that name takes the place of the members checked.</summary>
+    Private Shared Sub PickCountry(ByVal MyDialog As Cydalio.Win.OLAP.Source.DialogSelectFilterMembers, ByVal MyCountry As String)
+        Dim MyTree As TreeView = CType(Member(MyDialog, "tvAvailableMembers"), TreeView)
+        Dim MyLevel As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Country")
+        MyLevel.Expand()
+        Dim MyChecked As TreeNode = FindNode(MyTree.Nodes, Function(n) n.Checked)
+        Do While MyChecked IsNot Nothing
+            MyChecked.Checked = False
+            MyChecked = FindNode(MyTree.Nodes, Function(n) n.Checked)
+        Loop
+        MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = MyCountry).Checked = True
+        StatusButton(MyDialog, "ButtonOK").PerformClick()
+    End Sub
+
     <Fact>
-    Public Sub AFilterAddedFromTheCubeExplorerSlicesTheGridAndTheFilterExplorerTakesItOff()
+    Public Sub AFilterAddedFromTheCubeExplorerSlicesTheGridTheRibbonReplacesItAndTheFilterExplorerTakesItOff()
         Try
             DesignSamplePivot()
             Dim MyDesigned As String() = Cells()
@@ -54,8 +68,16 @@ Public Class PivotFilterTests
             ' The French stores' facts alone: 87,545 of sales in all.
             Assert.Equal({"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}, Cells())
 
+            ' The Home tab's Pivot Data Filter Axis group shows the filter; its Organize Members puts Germany in its place.
+            Dim MyFilter As RibbonSplitButton = CType(Member(mvarWindow, "RGPivotDataFilterAxis"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
+            Assert.Equal("France", MyFilter.Text)
+            Dim MyOrganize As RibbonButton = MyFilter.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Organize Members")
+            WithDialog(Of Cydalio.Win.OLAP.Source.DialogSelectFilterMembers)(AddressOf MyOrganize.PerformClick, Sub(d) PickCountry(d, "Germany"))
+            Wait()
+            Assert.Equal({"Bikes|6,900.00|5", "Accessories|726.00|30"}, Cells())
+
             CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
-            Assert.Equal({"France|True", "All|False"}, Filters())
+            Assert.Equal({"Germany|True", "All|False"}, Filters())
             ClickFilter(0)
             Wait()
             Assert.Equal(MyDesigned, Cells())
@@ -143,15 +165,7 @@ Public Class PivotFilterTests
             Dim MySource As FilterSource = mvarWindow.FilterExplorer.FilterSource
             Dim MyStore As Integer = Enumerable.Range(0, MySource.Rows.Count).Single(Function(r) CType(MySource.GetUserData(r, 0), Cydalio.Olap.Data.PivotFilter).Heirarchy.UniqueName = "[Store].[Geography]")
             WithDialog(Of Cydalio.Win.OLAP.Source.DialogSelectFilterMembers)(Sub() ClickFilter(MyStore),
-                Sub(d)
-                    ' The dialog opens on the filter's member (All, checked): France takes its place.
-                    Dim MyTree As TreeView = CType(Member(d, "tvAvailableMembers"), TreeView)
-                    Dim MyLevel As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Country")
-                    MyLevel.Expand()
-                    FindNode(MyTree.Nodes, Function(n) n.Checked).Checked = False
-                    MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "France").Checked = True
-                    StatusButton(d, "ButtonOK").PerformClick()
-                End Sub)
+                Sub(d) PickCountry(d, "France"))
             Wait()
             Dim MyFrance As String() = {"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}
             Assert.Equal(MyFrance, Cells(MyFirst))
