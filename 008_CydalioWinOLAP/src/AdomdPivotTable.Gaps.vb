@@ -108,10 +108,10 @@ Partial Public Class AdomdPivotTable
     End Sub
 
     ''' <summary>
-    ''' The members of a data cell, which the conditional explorer's Highlighting page lists: its row headers' captions,
-    ''' then its column headers'.
+    ''' The members of a data cell, which the conditional explorer's Highlighting page and the comments explorer's cell notes
+    ''' list: its row headers' captions, then its column headers'.
     ''' </summary>
-    Friend Function GetCellMembersCaption(ByVal MyRow As Integer, ByVal MyColumn As Integer) As String
+    Public Function GetCellMembersCaption(ByVal MyRow As Integer, ByVal MyColumn As Integer) As String
         Return String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C))).Concat(Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))))
     End Function
 
@@ -249,6 +249,9 @@ Partial Public Class AdomdPivotTable
             Next
             Me.DisplayExceptions()
             Me.DisplayConditionalFormats()
+            For Each MyNote As Cydalio.Olap.Data.PivotCellNote In Me.PivotData.PivotCellNotes.Where(Function(n) n.Row < Me.Rows.Count AndAlso n.Col < Me.Cols.Count)
+                Me.RefreshCell(MyNote.Row, MyNote.Col)
+            Next
             Me.DisplaySnapshotImage()
         Finally
             Me.EndUpdate()
@@ -310,6 +313,17 @@ Partial Public Class AdomdPivotTable
         If MyPivotQuery Is Nothing Then Exit Sub
         MyPivotQuery.CurrentMdx = Me.TableMdxCommand()
         Me.SaveParameters(MyPivotQuery)
+        Me.SaveCellNotes(MyPivotQuery)
+    End Sub
+
+    ''' <summary>
+    ''' The cell notes go into the query's cell notes node, each in the XML form PivotCellNote.BuildString writes (the first
+    ''' commit's SaveCellNotes, PivotTable.24, rests on a save layer no part holds); ParseCellNotes reads them back.
+    ''' </summary>
+    Private Sub SaveCellNotes(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery)
+        Dim MyNode As System.Xml.XmlNode = MyPivotQuery.PivotCellNotesNode
+        If MyNode Is Nothing OrElse Me.PivotData Is Nothing Then Exit Sub
+        MyNode.InnerXml = String.Concat(Me.PivotData.PivotCellNotes.Select(Function(n) n.BuildString()))
     End Sub
 
     ''' <summary>The table's parameters go into the query's parameters node, each in the XML form PivotParameter.BuildString writes.</summary>
@@ -338,6 +352,7 @@ Partial Public Class AdomdPivotTable
         mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyPivotQuery.Cube)
         mvarPivotData = New Cydalio.Olap.Data.PivotData(MyPivotQuery.Cube, MyMdxCommand, False)
         Me.ParseParameters(MyPivotQuery)
+        Me.ParseCellNotes(MyPivotQuery)
         Return True
     End Function
 

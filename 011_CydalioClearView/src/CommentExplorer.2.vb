@@ -31,6 +31,7 @@ Partial Public Class CommentExplorer
 
         Me.RTBComments.Text = ""
         Me.ItemsRequireInitialisation = False
+        Me.ShowCellNotes()
 
         ' A null Comments value or any load failure is swallowed, leaving the box empty.
         Try

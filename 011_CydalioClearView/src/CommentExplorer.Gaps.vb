@@ -36,6 +36,51 @@ Partial Public Class CommentExplorer
         MyItem.Image = MyIcon.ToBitmap()
     End Sub
 
+    ' The current pivot table's cell notes (the grid's Add Cell note), listed under the comments (issue 25): each note's
+    ' cell and text; its menu edits the picked note through the window's note dialog, as the grid's Edit Cell note asks
+    ' for it (EditComments), or removes it. No piece of the explorer holds such a list.
+    Friend WithEvents ListCellNotes As ListView
+    Private WithEvents MenuEditCellNote As ToolStripMenuItem
+    Private WithEvents MenuRemoveCellNote As ToolStripMenuItem
+
+    ' Makes the notes' list (called by New).
+    Private Sub PrepareCellNotes()
+        Me.ListCellNotes = New ListView() With {.Name = "ListCellNotes", .Dock = DockStyle.Bottom, .Height = 90, .View = View.Details, .FullRowSelect = True, .HideSelection = False, .MultiSelect = False}
+        Me.ListCellNotes.Columns.Add("Cell", 140)
+        Me.ListCellNotes.Columns.Add("Note", 160)
+        Me.MenuEditCellNote = New ToolStripMenuItem("Edit Cell note...") With {.Name = "MenuEditCellNote"}
+        Me.MenuRemoveCellNote = New ToolStripMenuItem("Remove Cell note...") With {.Name = "MenuRemoveCellNote"}
+        Me.ListCellNotes.ContextMenuStrip = New ContextMenuStrip()
+        Me.ListCellNotes.ContextMenuStrip.Items.AddRange({Me.MenuEditCellNote, Me.MenuRemoveCellNote})
+        Me.Controls.Add(Me.ListCellNotes)
+    End Sub
+
+    ' Lists the notes of the current pivot table, each with its cell's members and its text.
+    Friend Sub ShowCellNotes()
+        Me.ListCellNotes.Items.Clear()
+        Dim MyTable As Cydalio.Win.OLAP.AdomdPivotTable = TryCast(Me.Caller.PivotTable, Cydalio.Win.OLAP.AdomdPivotTable)
+        If MyTable Is Nothing OrElse MyTable.PivotData Is Nothing Then Exit Sub
+        For Each MyNote As Cydalio.Olap.Data.PivotCellNote In MyTable.PivotData.PivotCellNotes
+            Using MyText As New RichTextBox()
+                If MyNote.Comments.StartsWith("{\rtf") Then MyText.Rtf = MyNote.Comments Else MyText.Text = MyNote.Comments
+                Me.ListCellNotes.Items.Add(New ListViewItem({MyTable.GetCellMembersCaption(MyNote.Row, MyNote.Col), MyText.Text.Trim()}) With {.Tag = MyNote})
+            End Using
+        Next
+    End Sub
+
+    Private Sub OnCellNoteMenu(ByVal MySender As Object, ByVal e As EventArgs) Handles MenuEditCellNote.Click, MenuRemoveCellNote.Click
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.Caller.PivotTable
+        If MyTable Is Nothing OrElse Me.ListCellNotes.SelectedItems.Count = 0 Then Exit Sub
+        Dim MyNote As Object = Me.ListCellNotes.SelectedItems(0).Tag
+        If MySender Is Me.MenuEditCellNote Then
+            Me.Caller.OnPivotTableEvents(MyTable, Cydalio.Win.OLAP.PivotTableEvents.EditComments, MyNote)
+        Else
+            MyTable.PivotData.PivotCellNotes.Remove(CType(MyNote, Cydalio.Olap.Data.PivotCellNote))
+            MyTable.SetCellStyle(CType(MyNote, Cydalio.Olap.Data.PivotCellNote).Row, CType(MyNote, Cydalio.Olap.Data.PivotCellNote).Col, MyTable.Styles("DataStyle"))
+        End If
+        Me.ShowCellNotes()
+    End Sub
+
     ' Tells the user why the menus could not be prepared.
     Private Sub PublishError(ByVal MyException As Exception)
         MessageBox.Show(MyException.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)

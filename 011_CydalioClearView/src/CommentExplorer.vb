@@ -28,6 +28,7 @@ Partial Public Class CommentExplorer
         Me.mvarCaller = MyCaller
         Me.PreparePowerMenus()
         Me.PrepareMenus()
+        Me.PrepareCellNotes()
         ' The comment file name starts empty and is not set anywhere in this class.
         Me.mvarCommentFile = ""
         AddHandler Me.rtbComments.MouseDown, AddressOf Me.OnRTBCommentsMouseDown

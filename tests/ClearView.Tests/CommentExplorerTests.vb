@@ -31,7 +31,7 @@ End Module
 ''' File menu's Save goes with the report into its report file and shows again when the report opens anew; New clears it.
 ''' </summary>
 Public Class CommentExplorerTests
-    Inherits SampleWindowTests
+    Inherits CategoryPivotTests
 
     Private Shared Function Menu(ByVal MyExplorer As CommentExplorer, ByVal MyName As String) As ToolStripItem
         Return FindAll(Of MenuStrip)(MyExplorer).Single().Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) m.DropDownItems.Cast(Of ToolStripItem)()).Single(Function(i) i.Name = MyName)
@@ -59,6 +59,56 @@ Public Class CommentExplorerTests
         Menu(MyExplorer, "TSButtonNew").PerformClick()
         Menu(MyExplorer, "TSButtonSave").PerformClick()
         Assert.DoesNotContain("Bikes", mvarWindow.CurrentDocument.Comments)
+    End Sub
+
+    ''' <summary>Answers the window's next cell note dialog with this text and Accept.</summary>
+    Private Shared Sub AnswerNote(ByVal MyText As String)
+        Dim MyTimer As New Timer With {.Interval = 100}
+        AddHandler MyTimer.Tick, Sub()
+                                     Dim MyDialog As DialogComments = Application.OpenForms.OfType(Of DialogComments)().FirstOrDefault(Function(f) f.Visible)
+                                     If MyDialog Is Nothing Then Return
+                                     MyTimer.Stop()
+                                     FindAll(Of RichTextBox)(MyDialog).Single().Text = MyText
+                                     FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.OfType(Of RibbonButton)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                 End Sub
+        mvarAnswers.Add(MyTimer)
+        MyTimer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' A note added from a cell's menu is listed in the explorer with its cell, edited from the list's menu, saved with the
+    ''' report and listed again when it opens anew, its cell marked, and removed from the list's menu.
+    ''' </summary>
+    <Fact>
+    Public Sub ACellNoteIsListedEditedKeptWithTheReportAndRemovedInTheExplorer()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteCategoryPivot(False, MySource)
+        Dim MyRow As Integer = MyTable.Rows.Fixed, MyCol As Integer = MyTable.Cols.Fixed
+        Dim MyCell As String = CStr(MyTable(MyRow, 0)) & " - Sales Amount"
+        AnswerNote("Check returns")
+        RightClick(MyTable, MyRow, MyCol).Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Add Cell note...").PerformClick()
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBShowComments").PerformClick()
+        Dim MyList As ListView = FindAll(Of ListView)(mvarWindow.CommentExplorer).Single()
+        Assert.Equal({MyCell, "Check returns"}, MyList.Items.Cast(Of ListViewItem)().Single().SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(i) i.Text))
+
+        MyList.Items(0).Selected = True
+        AnswerNote("Recount")
+        MyList.ContextMenuStrip.Items("MenuEditCellNote").PerformClick()
+        Assert.Equal("Recount", MyList.Items.Cast(Of ListViewItem)().Single().SubItems(1).Text)
+
+        Dim MyReports As SolutionFolder = MySource.Solution.Reports
+        mvarWindow.CurrentDocument.Save(MyReports.GetQueryFile(Path.Combine(MyReports.DisplayLocation, "Notes.Cydalio")))
+        CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MySource.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Single())
+        Wait()
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBShowComments").PerformClick()
+        Assert.Equal({MyCell, "Recount"}, MyList.Items.Cast(Of ListViewItem)().Single().SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(i) i.Text))
+        Assert.Equal("DataStyleCellNote", mvarWindow.PivotTable.GetCellStyle(MyRow, MyCol).Name)
+
+        MyList.Items(0).Selected = True
+        MyList.ContextMenuStrip.Items("MenuRemoveCellNote").PerformClick()
+        Assert.Empty(MyList.Items)
+        Assert.Empty(mvarWindow.PivotTable.PivotData.PivotCellNotes)
+        Assert.Equal("DataStyle", mvarWindow.PivotTable.GetCellStyle(MyRow, MyCol).Name)
     End Sub
 
 End Class

@@ -10,8 +10,8 @@ Public MustInherit Class CategoryPivotTests
     Inherits SampleWindowTests
 
     ''' <summary>Executes in the window a pivot of Sales Amount by product category, the categories on its columns or its rows, as the MDX designer builds it.</summary>
-    Friend Function ExecuteCategoryPivot(ByVal MyCategoriesOnColumns As Boolean) As Cydalio.Win.OLAP.PivotTable
-        Dim MySource As DataSource = SampleSource()
+    Friend Function ExecuteCategoryPivot(ByVal MyCategoriesOnColumns As Boolean, Optional ByVal MySource As DataSource = Nothing) As Cydalio.Win.OLAP.PivotTable
+        If MySource Is Nothing Then MySource = SampleSource()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = MySource.Cube
         Dim MyBuilder As New ParserBuilder(MyCube)
         Dim MyCategories As New ParserObject(MyCube.Dimensions("[Product]").Hierarchies(0).Levels(1))

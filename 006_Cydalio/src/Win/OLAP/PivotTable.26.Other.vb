@@ -23,7 +23,7 @@ Namespace Win.OLAP
 	Partial Public MustInherit Class PivotTable
 		Inherits C1FlexGrid
 
-' Moved out of PivotTable.26.vb: ParsePivotParameters and ParseCellNotes are written against another design of the class
+' Moved out of PivotTable.26.vb: ParsePivotParameters is written against another design of the class
 ' (names that exist nowhere in this program); nothing calls them, so they stay out of the build (README).
 
         Protected Overridable Sub ParsePivotParameters(ByVal MyPivotQuery As PivotQuery)
@@ -45,29 +45,6 @@ Namespace Win.OLAP
                     ' to the existing Parameters.
                     If Parameter.Parse(ParameterNode) Then
                         Me.PivotParameters.Add(Parameter)
-                    End If
-                End If
-            Next
-
-        End Sub
-
-        Protected Overridable Sub ParseCellNotes(ByVal MyPivotQuery As PivotQuery)
-            Dim oXmlNodeListPivotCellNotes As XmlNode
-            Dim oNote As XmlNode
-            Dim CellNote As PivotCellNote
-
-            oXmlNodeListPivotCellNotes = MyPivotQuery.PivotCellNotesNode
-            If (oXmlNodeListPivotCellNotes Is Nothing) Then Return
-            If (oXmlNodeListPivotCellNotes.ChildNodes Is Nothing) Then Return
-            If (oXmlNodeListPivotCellNotes.ChildNodes.Count = 0) Then Return
-
-            For Each oNote In oXmlNodeListPivotCellNotes.ChildNodes
-                If oNote.Name = GetType(PivotCellNote).Name AndAlso oNote.ChildNodes IsNot Nothing AndAlso oNote.ChildNodes.Count > 0 Then
-                    CellNote = New PivotCellNote
-                    ' Notes whose Parse returns False are discarded; valid ones are appended to
-                    ' the existing PivotCellNotes.
-                    If CellNote.Parse(oNote) Then
-                        Me.PivotCellNotes.Add(CellNote)
                     End If
                 End If
             Next

@@ -79,6 +79,29 @@ Namespace Win.OLAP
         End Sub
 
 
+        Protected Overridable Sub ParseCellNotes(ByVal MyPivotQuery As PivotQuery)
+            Dim oXmlNodeListPivotCellNotes As XmlNode
+            Dim oNote As XmlNode
+            Dim CellNote As PivotCellNote
+
+            oXmlNodeListPivotCellNotes = MyPivotQuery.PivotCellNotesNode
+            If (oXmlNodeListPivotCellNotes Is Nothing) Then Return
+            If (oXmlNodeListPivotCellNotes.ChildNodes Is Nothing) Then Return
+            If (oXmlNodeListPivotCellNotes.ChildNodes.Count = 0) Then Return
+
+            For Each oNote In oXmlNodeListPivotCellNotes.ChildNodes
+                If oNote.Name = GetType(PivotCellNote).Name AndAlso oNote.ChildNodes IsNot Nothing AndAlso oNote.ChildNodes.Count > 0 Then
+                    CellNote = New PivotCellNote
+                    ' Notes whose ParserXMLNode returns False are discarded; valid ones are appended
+                    ' to the pivot data's PivotCellNotes, where the table keeps its notes.
+                    If CellNote.ParserXMLNode(oNote) Then
+                        Me.PivotData.PivotCellNotes.Add(CellNote)
+                    End If
+                End If
+            Next
+
+        End Sub
+
         ''' <summary>
         ''' Created on first read, so callers never get Nothing.
         ''' </summary>
