@@ -607,6 +607,8 @@ Partial Public Class AdomdPivotTable
                 Me.DoCalculatedSetOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
+            Case PivotTableOperations.RemoveSubcube, PivotTableOperations.ReplaceSubcube
+                Me.DoSubcubeOperation(MyOperation, TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy))
             Case PivotTableOperations.ReplaceFilter
                 ' The members of a filter's hierarchy (given itself, as a filter member or as a pivot
                 ' filter) are picked again and take its place on the filter axis, and the table runs.
@@ -783,6 +785,31 @@ Partial Public Class AdomdPivotTable
         If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
         mvarParserBuilder.FilterParser.RemoveHierarchy(MyHierarchy)
         Me.ExecuteFilterAxis()
+    End Sub
+
+    ''' <summary>
+    ''' A hierarchy of the table's subcube (the window's Pivot Data Subcube group) leaves it, or takes the members picked
+    ''' again in the filter members dialog of the hierarchy in its place; the subcube's MDX is made again and the table
+    ''' runs. No piece of the first commit holds these operations.
+    ''' </summary>
+    Private Sub DoSubcubeOperation(ByVal MyOperation As PivotTableOperations, ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy)
+        If MyHierarchy Is Nothing OrElse mvarParserBuilder Is Nothing Then Exit Sub
+        Dim MyParser As Cydalio.OlapParser.Parser = mvarParserBuilder.SubcubeParser
+        If MyOperation = PivotTableOperations.ReplaceSubcube Then
+            Dim MyObjects As Cydalio.OlapParser.ParserObjects = Nothing
+            Using MyDialog As New Cydalio.Win.OLAP.Source.DialogSelectFilterMembers(MyHierarchy, Me.ColorSchema, True)
+                MyDialog.MultiSelect = True
+                MyDialog.ShowDialog()
+                If MyDialog.DialogOk Then MyObjects = MyDialog.ParserObjects
+            End Using
+            If MyObjects Is Nothing OrElse MyObjects.Count = 0 Then Exit Sub
+            MyParser.ReplaceHierarchy(MyHierarchy, MyObjects)
+        Else
+            MyParser.RemoveHierarchy(MyHierarchy)
+        End If
+        MyParser.PrepareMdxForSubcube(mvarParserBuilder.Cube, False)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
     End Sub
 
     ''' <summary>The filter axis makes its WHERE clause again, and the table runs the builder's MDX.</summary>

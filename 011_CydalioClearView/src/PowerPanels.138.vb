@@ -223,7 +223,7 @@ Partial Public Class PowerPanels
     ''' their object is current (the analysis tabs also with a pivot table, whose measures an
     ''' exception or distribution analysis starts from), and the save, print and close commands
     ''' need a document; the Pivot Data Filter Axis group and the filter explorer, while shown, list
-    ''' the current table's filters, and the Report Filters group the filters of its document's tables.
+    ''' the current table's filters, the Pivot Data Subcube group its subcube's hierarchies, and the Report Filters group the filters of its document's tables.
     ''' PowerPanels.124 holds the ribbon update of another designer's tabs and stays out of the
     ''' build (README).
     ''' </summary>
@@ -236,6 +236,8 @@ Partial Public Class PowerPanels
         Me.InitialiseRowColDimensions(Me.PivotTable)
         Me.RGPivotDataFilterAxis.Items.Clear()
         Me.InitialiseFilterMenus(Me.PivotTable)
+        Me.RGPivotDataSubcube.Items.Clear()
+        Me.InitialiseSubcubeMenus(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph2dMenus(Me.PivotTable)
         If MyHasTable Then Me.PreparePivotGraph3DMenus(Me.PivotTable)
         Me.RCTFilters.Visible = MyHasTable

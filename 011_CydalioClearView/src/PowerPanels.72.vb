@@ -48,18 +48,19 @@ Partial Public Class PowerPanels
 #Region " Subroutines "
 
     ''' <summary>
-    ''' Adds one split button per filtering hierarchy to the subcube ribbon group. Nothing is added
-    ''' if the table, query, parser or hierarchy list is missing or empty.
+    ''' Adds one split button per hierarchy of the table's subcube to the Data tab's Pivot Data
+    ''' Subcube group. Nothing is added if the table, query builder, parser or hierarchy list is
+    ''' missing or empty.
     ''' </summary>
     Private Sub InitialiseSubcubeMenus(ByVal MyPivotTable As Cydalio.Win.OLAP.PivotTable)
 
         If MyPivotTable Is Nothing Then Exit Sub
-        If MyPivotTable.Query Is Nothing Then Exit Sub
-        If MyPivotTable.Query.Parser Is Nothing Then Exit Sub
+        If MyPivotTable.ParserBuilder Is Nothing Then Exit Sub
+        If MyPivotTable.ParserBuilder.SubcubeParser Is Nothing Then Exit Sub
 
-        Dim MyParser As Cydalio.OlapParser.Parser = MyPivotTable.Query.Parser
+        Dim MyParser As Cydalio.OlapParser.Parser = MyPivotTable.ParserBuilder.SubcubeParser
 
-        If MyParser.Hierarchies.Count <= 0 Then Exit Sub
+        If MyParser.ParserHierarchies.Count <= 0 Then Exit Sub
 
         Dim MyHierarchyLevel As String
         Dim MyRibbonButtonReplaceMenu As C1.Win.C1Ribbon.RibbonButton
@@ -69,7 +70,7 @@ Partial Public Class PowerPanels
         Dim MyRibbonButtonRemoveSubcube As CVRibbonButton
         Dim MySplitButtonSubcube As C1.Win.C1Ribbon.RibbonSplitButton
 
-        For Each MyHierarchy In MyParser.Hierarchies
+        For Each MyHierarchy In MyParser.ParserHierarchies
 
             ' Entries without a resolved hierarchy are skipped, because every tag below must hold
             ' one.
@@ -145,13 +146,13 @@ Partial Public Class PowerPanels
             MySplitButtonSubcube.Tag = MyHierarchy.Hierarchy
 
             ' A separator goes between buttons only, never before the first one in the group.
-            If Me.RibbonGroupSubcube.Items.Count > 0 Then
+            If Me.RGPivotDataSubcube.Items.Count > 0 Then
 
-                Me.RibbonGroupSubcube.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
+                Me.RGPivotDataSubcube.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator)
 
             End If
 
-            Me.RibbonGroupSubcube.Items.Add(MySplitButtonSubcube)
+            Me.RGPivotDataSubcube.Items.Add(MySplitButtonSubcube)
 
         Next
 
@@ -176,9 +177,9 @@ Partial Public Class PowerPanels
         ' The tag must be exactly this hierarchy type; a derived type is ignored.
         If MyRibbonButton.Tag.GetType IsNot GetType(Cydalio.Connectors.Olap.Hierarchy) Then Exit Sub
 
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
-        Me.ActiveTable.ManageOperation(PivotTableOperations.RemoveSubcube, MyRibbonButton.Tag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.RemoveSubcube, MyRibbonButton.Tag)
 
     End Sub
 
@@ -192,7 +193,7 @@ Partial Public Class PowerPanels
 
         If MySender Is Nothing Then Exit Sub
 
-        If Me.ActiveTable Is Nothing Then Exit Sub
+        If Me.PivotTable Is Nothing Then Exit Sub
 
         MyTag = Nothing
 
@@ -214,7 +215,7 @@ Partial Public Class PowerPanels
 
         If MyTag.GetType IsNot GetType(Cydalio.Connectors.Olap.Hierarchy) Then Exit Sub
 
-        Me.ActiveTable.ManageOperation(PivotTableOperations.ReplaceSubcube, MyTag)
+        Me.PivotTable.DoThisOperation(PivotTableOperations.ReplaceSubcube, MyTag)
 
     End Sub
 

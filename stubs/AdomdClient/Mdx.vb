@@ -1,6 +1,7 @@
 ' Stand-in for Analysis Services' MDX engine: a small parser and evaluator of the queries the program
 ' builds, over the fact rows of the cube file. It knows SELECT ... ON COLUMNS/ROWS/AXIS(n) FROM [Cube]
-' WHERE (slicer), WITH MEMBER (a formula over the cells; its properties skipped) and WITH SET,
+' or FROM ( subselect: SELECT set ON 0 FROM ... ), WHERE (slicer), WITH MEMBER (a formula over the
+' cells; its properties skipped) and WITH SET,
 ' NON EMPTY, DIMENSION PROPERTIES (skipped: members carry their level's properties), CELL PROPERTIES
 ' (properties beyond value, formatted value and format string come back empty), sets in braces,
 ' tuples, members by unique name or path, .Members/.AllMembers/.Children/.Parent/.FirstChild/
@@ -43,6 +44,10 @@ Namespace Microsoft.AnalysisServices.AdomdClient
         Private ReadOnly Formulas As New Dictionary(Of Member, List(Of Token))
         ''' <summary>The sets that WITH defines, taken under the slicer.</summary>
         Private ReadOnly Sets As New Dictionary(Of String, List(Of Token))
+        ''' <summary>The sets of the subselects (FROM ( SELECT set ON 0 FROM ... )): a fact row counts only under a tuple of each.</summary>
+        Private ReadOnly Subcubes As New List(Of List(Of Member()))
+        ''' <summary>Where the query goes on after its FROM clause (the cube's name or the subselect's closing parenthesis).</summary>
+        Private AfterFrom As Integer
 
         Friend Sub New(database As CubeDatabase, text As String, parameters As AdomdParameterCollection)
             Me.Database = database
@@ -170,7 +175,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 Pos = definitions
                 Define()
             End If
-            Pos = from + 2
+            Pos = AfterFrom
             If Accept("WHERE") Then Slicer = ToSet(ParsePrimary())
             If Slicer.Count = 0 Then Slicer.Add(New Member() {})
             Dim query = Tokens, afterSlicer = Pos
@@ -231,7 +236,7 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 If t.Kind = Kind.Sym AndAlso "({".Contains(t.Text) Then depth += 1
                 If t.Kind = Kind.Sym AndAlso ")}".Contains(t.Text) Then depth -= 1
                 If depth = 0 AndAlso t.Kind = Kind.Word AndAlso t.Text.Equals("FROM", StringComparison.OrdinalIgnoreCase) Then
-                    If Tokens(i + 1).Kind = Kind.Sym AndAlso Tokens(i + 1).Text = "(" Then Fail("subselects are not supported")
+                    If Tokens(i + 1).Kind = Kind.Sym AndAlso Tokens(i + 1).Text = "(" Then Return Subselect(i)
                     Cube = Database.Cubes.FirstOrDefault(Function(c) c.Name.Equals(Tokens(i + 1).Text, StringComparison.OrdinalIgnoreCase))
                     If Cube Is Nothing Then Throw New AdomdErrorResponseException("The cube '" & Tokens(i + 1).Text & "' either does not exist or has not been processed.")
                     For Each d In Cube.DimensionList
@@ -244,11 +249,39 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                     Next
                     Cube.NamedSetList.ForEach(Sub(s) Names(s.UniqueName) = s)
                     If Tokens(i + 1).Kind <> Kind.Name AndAlso Tokens(i + 1).Kind <> Kind.Word Then Fail("FROM must name a cube")
+                    AfterFrom = i + 2
                     Return i
                 End If
             Next
             Fail("FROM is missing")
             Return -1
+        End Function
+
+        ''' <summary>
+        ''' A subselect after the FROM at that index: its own FROM (a cube or another subselect) is found first, then its
+        ''' set on axis 0 joins the subcubes; the query goes on after its closing parenthesis.
+        ''' </summary>
+        Private Function Subselect(from As Integer) As Integer
+            Dim close = from + 1, depth = 0
+            Do
+                If Tokens(close).Kind = Kind.End Then Fail("a subselect is not closed")
+                If Tokens(close).Kind = Kind.Sym AndAlso "({".Contains(Tokens(close).Text) Then depth += 1
+                If Tokens(close).Kind = Kind.Sym AndAlso ")}".Contains(Tokens(close).Text) Then depth -= 1
+                If depth = 0 Then Exit Do
+                close += 1
+            Loop
+            Pos = from + 2
+            Expect("SELECT")
+            Dim start = Pos
+            FindCube()
+            Pos = start
+            If Accept("NON") Then Expect("EMPTY")
+            Dim subcube = ParseSet()
+            Expect("ON")
+            If AxisNumber() <> 0 Then Fail("a subselect takes axis 0 only")
+            Subcubes.Add(subcube)
+            AfterFrom = close + 1
+            Return from
         End Function
 
         Private Function AxisNumber() As Integer
@@ -406,7 +439,8 @@ Namespace Microsoft.AnalysisServices.AdomdClient
                 For Each row In Cube.Facts
                     Dim value As Double
                     If row.Values.TryGetValue(measure, value) AndAlso
-                        filters.All(Function(m) m.LeafKeys.Contains(row.Keys(m.Hierarchy.Dimension))) Then
+                        filters.All(Function(m) m.LeafKeys.Contains(row.Keys(m.Hierarchy.Dimension))) AndAlso
+                        Subcubes.All(Function(c) c.Any(Function(t) t.All(Function(m) m.Measure IsNot Nothing OrElse m.LeafKeys.Contains(row.Keys(m.Hierarchy.Dimension))))) Then
                         total += value
                         found = True
                     End If

@@ -11,7 +11,8 @@ Imports Xunit
 ''' On the pivot of two measures by product category designed from the window: a member's Add to Filter Area in the
 ''' Cube Explorer slices the grid by it, the Pivot Data Filter Axis group's Organize Members puts another in its place,
 ''' the Filter Explorer lists that filter as the user's and a click on it takes it off again; with a second pivot in the report and cascading allowed, members picked from a click on a filter slice
-''' both pivots and the Report Filters group's Remove takes them off both; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
+''' both pivots and the Report Filters group's Remove takes them off both; a subcube dragged in the MDX Builder bounds
+''' the grid and the Pivot Data Subcube group's Remove takes it off; Change Data Source runs the pivot on another registered cube, and Connect To Cube runs it again on its
 ''' cube as it now stands; the MDX editor's Dimensions, Measures and Sets pages list the cube as the MDX designer's do.
 ''' </summary>
 Public Class PivotFilterTests
@@ -82,6 +83,35 @@ Public Class PivotFilterTests
             Wait()
             Assert.Equal(MyDesigned, Cells())
             Assert.Equal({"All|False", "All|False"}, Filters())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASubcubeFromTheMdxBuilderBoundsTheGridAndTheRibbonTakesItOff()
+        Try
+            DesignSamplePivot()
+            Dim MyDesigned As String() = Cells()
+            ' The MDX Builder opens the pivot's design: Germany dragged onto its subcube.
+            Dim MyBuilder As RibbonButton = CType(Member(mvarWindow, "RBMDXBuilder"), RibbonButton)
+            WithDialog(Of PowerMDXDesigner)(AddressOf MyBuilder.PerformClick,
+                Sub(m)
+                    Dim MyDimensions As DimOlapReport = FindAll(Of DimOlapReport)(m)(0)
+                    MyDimensions.ExpandAll()
+                    Drag(MyDimensions, "Germany", FindAll(Of DataOlapReport)(m).Single(Function(l) l.DataType = DataOlapReportEnum.SubcubeData))
+                    CType(Member(m, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Wait()
+            ' The Berlin store's facts alone.
+            Assert.Equal({"Bikes|6,900.00|5", "Accessories|726.00|30"}, Cells())
+
+            ' The Data tab's Pivot Data Subcube group shows the subcube's hierarchy; its Remove takes it off.
+            Dim MySubcube As RibbonSplitButton = CType(Member(mvarWindow, "RGPivotDataSubcube"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
+            MySubcube.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Remove").PerformClick()
+            Wait()
+            Assert.Equal(MyDesigned, Cells())
+            Assert.Empty(CType(Member(mvarWindow, "RGPivotDataSubcube"), RibbonGroup).Items.OfType(Of RibbonSplitButton)())
         Finally
             Unregister()
         End Try
