@@ -117,7 +117,13 @@ Partial Public MustInherit Class CVReportSheet
         MyControl.Dock = DockStyle.Fill
         MyPanel.Controls.Add(MyControl)
         RaiseDocumentEvent(CVDocumentEvents.Executing, Nothing)
-        Me.Execute(MyPanel)
+        ' A sheet of a document still being built is on no form yet, and its table's events (a SQL
+        ' statement's error included) would find no window: the panel runs once the window has placed it.
+        If Me.FindForm() Is Nothing AndAlso Me.OwnerDocument IsNot Nothing AndAlso Me.OwnerDocument.OwnerForm IsNot Nothing AndAlso Me.OwnerDocument.OwnerForm.IsHandleCreated Then
+            Me.OwnerDocument.OwnerForm.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), MyPanel)
+        Else
+            Me.Execute(MyPanel)
+        End If
         RaiseDocumentEvent(CVDocumentEvents.Executed, Nothing)
     End Sub
 

@@ -30,7 +30,8 @@ Partial Public Class FormSQLConnection
         ' listed.
         CboDatabases.Items.Clear()
 
-        ' Any failure to connect or read the schema ends up here, leaving the list empty.
+        ' Any failure to connect or read the schema ends up here, leaving the list empty, and the
+        ' server's message is shown as OK shows a refused data source.
         Try
             Using connection As SqlConnection = New SqlConnection(builder.ConnectionString)
                 connection.Open()
@@ -46,6 +47,7 @@ Partial Public Class FormSQLConnection
                 End If
             End Using
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, "Error selecting Database", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Preselect the first database only when the load returned at least one.

@@ -230,6 +230,8 @@ Namespace C1.Win.C1Command
 
         Public Shadows Property SelectedTab As C1DockingTabPage
             Get
+                ' Mono's TabControl keeps the index of a removed last page (the window's Close): no page is selected then.
+                If SelectedIndex >= TabCount Then Return Nothing
                 Return TryCast(MyBase.SelectedTab, C1DockingTabPage)
             End Get
             Set(value As C1DockingTabPage)
