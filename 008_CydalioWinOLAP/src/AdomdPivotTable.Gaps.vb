@@ -557,7 +557,7 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
     ''' distribution analysis is run over the grid or taken off it, a calculated member or set is created, edited or
-    ''' removed on its axis; the rest go to the base table.
+    ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed or moved; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
         Select Case MyOperation
@@ -622,6 +622,8 @@ Partial Public Class AdomdPivotTable
                 Me.DoMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.RowAxisFunction_Edit, PivotTableOperations.RowAxisFunction_Remove, PivotTableOperations.ColumnAxisFunction_Edit, PivotTableOperations.ColumnAxisFunction_Remove
                 Me.DoAxisFunctionOperation(MyOperation, MyObject)
+            Case PivotTableOperations.IsolateHierarchy, PivotTableOperations.RemoveHierarchy, PivotTableOperations.PositionTopLeft, PivotTableOperations.PositionRightBottom
+                Me.DoHierarchyOperation(MyOperation, TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy))
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select

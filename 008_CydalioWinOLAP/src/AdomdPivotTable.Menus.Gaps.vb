@@ -166,6 +166,37 @@ Partial Public Class AdomdPivotTable
         If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
     End Sub
 
+    ''' <summary>
+    ''' A hierarchy's ribbon menu (the window's Pivot Data Row Axis and Column Axis groups): its axis shows it alone
+    ''' (isolate), loses it (remove), or shows it one place up or left (top-left) or down or right (bottom-right); the
+    ''' table runs again.
+    ''' </summary>
+    Private Sub DoHierarchyOperation(ByVal MyOperation As PivotTableOperations, ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy)
+        Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyHierarchy)
+        If MyAxis = Cydalio.Olap.Data.PivotAxisIndex.None Then Exit Sub
+        Dim MyParser As Cydalio.OlapParser.Parser = Me.GetAxisParser(MyAxis)
+        Select Case MyOperation
+            Case PivotTableOperations.IsolateHierarchy
+                MyParser.IsolateHierarchy(MyHierarchy)
+            Case PivotTableOperations.RemoveHierarchy
+                MyParser.RemoveHierarchy(MyHierarchy)
+            Case Else
+                Dim MyNames As New Cydalio.Common.Strings.CVStrings
+                For Each MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy In MyParser.ParserHierarchies
+                    MyNames.Add(MyParserHierarchy.UniqueName)
+                Next
+                Dim MyIndex As Integer = MyNames.IndexOf(MyHierarchy.UniqueName)
+                Dim MyPlace As Integer = If(MyOperation = PivotTableOperations.PositionTopLeft, MyIndex - 1, MyIndex + 1)
+                If MyIndex < 0 OrElse MyPlace < 0 OrElse MyPlace >= MyNames.Count Then Exit Sub
+                MyNames(MyIndex) = MyNames(MyPlace)
+                MyNames(MyPlace) = MyHierarchy.UniqueName
+                MyParser.OrganizeHierarchies(MyNames)
+        End Select
+        MyParser.PrepareMdx(MyAxis, False)
+        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
+        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+    End Sub
+
     ''' <summary>The parser of the table's query for an axis: the columns' or the rows'.</summary>
     Private Function GetAxisParser(ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex) As Cydalio.OlapParser.Parser
         Return If(MyAxis = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn, mvarParserBuilder.ColumnParser, mvarParserBuilder.RowParser)

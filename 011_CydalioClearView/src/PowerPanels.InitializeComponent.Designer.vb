@@ -3004,6 +3004,7 @@ Partial Class PowerPanels
         AddHandler Me.RSBPivotGraph2D.Click, AddressOf Me.OnRSBPivotGraph2D
         AddHandler Me.RBPivotOptions.Click, AddressOf Me.RSBPivotOptions_Click
         AddHandler Me.RBPivotSwapAxis.Click, AddressOf Me.OnRBSwapAxis
+        AddHandler Me.RSBFind.Click, AddressOf Me.OnFind
         AddHandler Me.RBChangeDataSource.Click, AddressOf Me.OnChangeDataSource
         AddHandler Me.RBMDXBuilder.Click, AddressOf Me.OnRBMDXBuilder
         AddHandler Me.RSBFilterExplorer.Click, AddressOf Me.OnFilterExplorer

@@ -154,20 +154,27 @@ Public MustInherit Class CubeWindowTests
     End Sub
 
     Protected Sub Design(ByVal MyDesigner As PowerMDXDesigner)
+        Design(MyDesigner, New String() {"Category"})
+    End Sub
+
+    Private Sub Design(ByVal MyDesigner As PowerMDXDesigner, ByVal MyRows As String())
         Dim MyBrowsers As List(Of DimOlapReport) = FindAll(Of DimOlapReport)(MyDesigner)
         Dim MyLists As List(Of DataOlapReport) = FindAll(Of DataOlapReport)(MyDesigner)
         AddTo(MyBrowsers(1), "Sales Amount", "MenuAddToColumns", "Sales Amount")
         Drag(MyBrowsers(1), "Quantity", MyLists.Single(Function(l) l.DataType = DataOlapReportEnum.ColumnData))
-        AddTo(MyBrowsers(0), "Category", "MenuAddToRows", "Category")
-        Assert.Equal({"Category"}, MyLists.Single(Function(l) l.DataType = DataOlapReportEnum.RowData).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        For Each MyRow As String In MyRows
+            AddTo(MyBrowsers(0), MyRow, "MenuAddToRows", MyRow)
+        Next
+        Assert.Equal(MyRows, MyLists.Single(Function(l) l.DataType = DataOlapReportEnum.RowData).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
         CType(Member(MyDesigner, "ButtonOK"), RibbonButton).PerformClick()
     End Sub
 
     ''' <summary>
     ''' Registers the sample cube and designs from New Report Olap a pivot of Sales Amount (by the add-to menu) and
-    ''' Quantity (dragged) by product category (by the add-to menu), accepted into a new report of the window.
+    ''' Quantity (dragged) by product category (by the add-to menu), accepted into a new report of the window;
+    ''' the other levels given are added to the rows after it.
     ''' </summary>
-    Protected Sub DesignSamplePivot()
+    Protected Sub DesignSamplePivot(ByVal ParamArray MyMoreRows As String())
         RegisterSampleCube()
         Dim MyNewReport As RibbonButton = CType(Member(mvarWindow, "RBNewReportOlap1"), RibbonButton)
         WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyNewReport.PerformClick,
@@ -175,7 +182,7 @@ Public MustInherit Class CubeWindowTests
                 Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
                 Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName).Bounds
                 Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
-                WhenShown(Of PowerMDXDesigner)(AddressOf Design)
+                WhenShown(Of PowerMDXDesigner)(Sub(MyDesigner) Design(MyDesigner, New String() {"Category"}.Concat(MyMoreRows).ToArray()))
                 CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
             End Sub)
         Wait()

@@ -1,12 +1,16 @@
 Imports System.Linq
+Imports System.Windows.Forms
 Imports C1.Win.C1Ribbon
 Imports Cydalio.ClearView
 Imports Xunit
 
 ''' <summary>
-''' Exploring a pivot from the window's ribbon once it shows data (the pivot of two measures by product category designed
-''' from New Report Olap): Pivot Swap Axis puts the measures on the rows, and the history's Previous and Next go back
-''' to the first layout and forth to the swapped one, their buttons enabled as the history allows.
+''' Exploring a pivot from the window's ribbon and the grid's menus once it shows data (the pivot of two measures by
+''' product category designed from New Report Olap): Pivot Swap Axis puts the measures on the rows, and the history's
+''' Previous and Next go back to the first layout and forth to the swapped one, their buttons enabled as the history
+''' allows; a member's row menu drills it down, a column member's menu collapses it back; the ribbon's Rows group holds a
+''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
+''' the member search dialog.
 ''' </summary>
 Public Class PivotExploreTests
     Inherits CubeWindowTests
@@ -37,6 +41,110 @@ Public Class PivotExploreTests
             Assert.False(CType(Member(mvarWindow, "RBHistoryPrevious"), RibbonButton).Enabled)
             Click("RBHistoryNext")
             Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>Right-clicks the grid's cell and gives the item of the menu it opens along those texts.</summary>
+    Private Function GridMenu(ByVal MyRow As Integer, ByVal MyCol As Integer, ByVal ParamArray MyTexts As String()) As ToolStripItem
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        Dim MyCell As Drawing.Rectangle = MyTable.GetCellRect(MyRow, MyCol)
+        Dim MyClick As New MouseEventArgs(MouseButtons.Right, 1, MyCell.X + 3, MyCell.Y + 3, 0)
+        Raise(MyTable, "OnMouseMove", MyClick)
+        Raise(MyTable, "OnMouseUp", MyClick)
+        Dim MyMenu As ContextMenuStrip = CType(Member(MyTable, "PopupMenu"), ContextMenuStrip)
+        MyMenu.Close()
+        Dim MyItems As ToolStripItemCollection = MyMenu.Items
+        Dim MyItem As ToolStripItem = Nothing
+        For Each MyText As String In MyTexts
+            MyItem = MyItems.Cast(Of ToolStripItem)().First(Function(i) i.Text.StartsWith(MyText))
+            If TypeOf MyItem Is ToolStripMenuItem Then MyItems = CType(MyItem, ToolStripMenuItem).DropDownItems
+        Next
+        Return MyItem
+    End Function
+
+    <Fact>
+    Public Sub TheGridMenusDrillAMemberDownAndUp()
+        Try
+            DesignSamplePivot()
+            Dim MyDrill As ToolStripMenuItem = CType(GridMenu(2, 0, "Drill to Next Level", "Accessories"), ToolStripMenuItem)
+            MyDrill.DropDownItems(0).PerformClick()
+            Wait()
+            Assert.Equal({"Category|Sales Amount|Quantity", "Bikes|92,100.00|68", "Helmet|1,645.00|47", "Water Bottle|176.00|22", "Clothing|1,250.00|25"}, Cells())
+
+            Click("RBPivotSwapAxis")
+            GridMenu(0, 2, "Collapse").PerformClick()
+            Wait()
+            Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    Private Function RowButtons() As List(Of RibbonSplitButton)
+        Return CType(Member(mvarWindow, "RGPivotDataRowAxis"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().ToList()
+    End Function
+
+    Private Sub ClickRowItem(ByVal MyHierarchy As String, ByVal MyItem As String)
+        ' The hierarchy's own Remove follows the calculated members' and sets' Remove menus.
+        RowButtons().Single(Function(b) b.Text = MyHierarchy).Items.OfType(Of RibbonButton)().Last(Function(b) b.Text = MyItem).PerformClick()
+        Wait()
+    End Sub
+
+    <Fact>
+    Public Sub TheRibbonIsolatesARowHierarchy()
+        Try
+            DesignSamplePivot("Year")
+            Assert.Equal({"Calendar", "Product"}, RowButtons().Select(Function(b) b.Text).OrderBy(Function(t) t))
+            ClickRowItem("Product", "Isolate")
+            Assert.Equal({"Category|Sales Amount|Quantity", "Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}, Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheRibbonRemovesARowHierarchy()
+        Try
+            DesignSamplePivot("Year")
+            ClickRowItem("Product", "Remove")
+            Assert.Equal({"Year|Sales Amount|Quantity", "2023|53,959.00|80", "2024|41,212.00|82"}, Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheRibbonMovesARowHierarchyUpAndDown()
+        Try
+            DesignSamplePivot("Year")
+            Dim MySecond As String = RowButtons()(1).Text
+            ClickRowItem(MySecond, "Move Up")
+            Assert.Equal(MySecond, RowButtons()(0).Text)
+            Assert.Contains(If(MySecond = "Product", "Bikes|2023|52,800.00|39", "2023|Bikes|52,800.00|39"), Cells())
+            ClickRowItem(MySecond, "Move Down")
+            Assert.Contains(If(MySecond = "Product", "2023|Bikes|52,800.00|39", "Bikes|2023|52,800.00|39"), Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FindSelectsTheMemberItFinds()
+        Try
+            DesignSamplePivot()
+            Dim MyFind As RibbonSplitButton = CType(Member(mvarWindow, "RSBFind"), RibbonSplitButton)
+            WithDialog(Of Cydalio.Win.OLAP.Source.DialogSearchMembersComplex)(AddressOf MyFind.PerformClick,
+                Sub(d)
+                    Dim MyLevels As C1.Win.C1InputPanel.InputComboBox = CType(Member(d, "cboLevels"), C1.Win.C1InputPanel.InputComboBox)
+                    MyLevels.SelectedIndex = MyLevels.Items.IndexOf(MyLevels.Items.Cast(Of C1.Win.C1InputPanel.InputOption)().Single(Function(o) o.Text = "Category"))
+                    CType(Member(d, "txtSearchString"), C1.Win.C1InputPanel.InputTextBox).Text = "Cloth"
+                    CType(Member(d, "ButtonSearch"), RibbonButton).PerformClick()
+                    CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+            Assert.Equal("Clothing", CStr(MyTable(MyTable.Row, MyTable.Col)))
         Finally
             Unregister()
         End Try

@@ -170,9 +170,10 @@ Partial Public Class Parser
       MyParserHierarchies = Me.ParserHierarchies.Clone(Me.ParserHierarchies.IsFunctionDefined, True)
     End If
 
-    mvarParserObjects = mvarParserObjects.Isolate(MyHierarchy.Name)
+    mvarParserObjects = mvarParserObjects.Isolate(MyHierarchy.UniqueName)
 
     Me.ParserHierarchies.Clear()
+    Me.ExtractParserObjects()
 
     Me.ParserFilterMembers.Clear()
 
@@ -184,9 +185,8 @@ Partial Public Class Parser
 
       For Each MyParserHierarchy As ParserHierarchy in MyParserHierarchies
 
-        ' Functions are restored only for the isolated hierarchy, matched by its Name against
-        ' UniqueName.
-        If (MyParserHierarchy.ParserFunctions.Count > 0) And (MyParserHierarchy.UniqueName = MyHierarchy.Name) then
+        ' Functions are restored only for the isolated hierarchy, matched by its unique name.
+        If (MyParserHierarchy.ParserFunctions.Count > 0) And (MyParserHierarchy.UniqueName = MyHierarchy.UniqueName) then
 
           If Not (Me.ParserHierarchies(MyParserHierarchy.UniqueName) is nothing) then
 

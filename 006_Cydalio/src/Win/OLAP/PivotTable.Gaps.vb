@@ -5,6 +5,28 @@ Namespace Win.OLAP
     ' written for another design (see PivotTable.6.Other.vb): here as the build reads them.
     Partial Public MustInherit Class PivotTable
 
+        ''' <summary>
+        ''' The ribbon's Find on a hierarchy: the member search dialog opens in find mode on it, and the first
+        ''' header cell showing a member it found is selected (the grid scrolls to it).
+        ''' </summary>
+        Public Overridable Sub Find(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy)
+            If MyHierarchy Is Nothing Then Exit Sub
+            Using MyDialog As New Source.DialogSearchMembersComplex(MyHierarchy, Me.ColorSchema, True)
+                MyDialog.ShowDialog(Me)
+                If Not MyDialog.DialogOk OrElse MyDialog.Members Is Nothing Then Exit Sub
+                For Each MyMember As Cydalio.Connectors.Olap.Member In MyDialog.Members
+                    For MyRow As Integer = 0 To Me.Rows.Count - 1
+                        For MyCol As Integer = 0 To Me.Cols.Count - 1
+                            If (MyRow < Me.Rows.Fixed OrElse MyCol < Me.Cols.Fixed) AndAlso CStr(Me(MyRow, MyCol)) = MyMember.Caption Then
+                                Me.Select(MyRow, MyCol)
+                                Exit Sub
+                            End If
+                        Next
+                    Next
+                Next
+            End Using
+        End Sub
+
         ' The column header rows: one row for each hierarchy on axis 0.
         Public ReadOnly Property FixedRowCount As Integer
             Get
