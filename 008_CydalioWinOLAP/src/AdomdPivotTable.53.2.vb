@@ -199,7 +199,7 @@ Partial Public Class AdomdPivotTable
         ' With selected members, the parser's set expression is used. Otherwise the expression is
         ' built around the hierarchy's unique name.
         If ParserHierarchy.ParserMembers.Count > 0 Then
-            MySetMDX = MySetMDX & ParserHierarchy.SetMDX
+            MySetMDX = MySetMDX & ParserHierarchy.Expression
         Else
             MySetMDX = MySetMDX & "{|"
             MySetMDX = MySetMDX & ParserHierarchy.UniqueName
@@ -213,19 +213,18 @@ Partial Public Class AdomdPivotTable
         End If
 
         Select Case MyOperation
-            Case PivotTableOperations.ExportCalculatedSet
+            Case PivotTableOperations.ExportCalculatedSet_Local
                 tmpCalculatedSet = Nothing
 
                 ' The form is disposed in Finally whether or not the user confirmed. Its result is
                 ' read before disposal and added to the hierarchy only afterwards.
-                FormCalcSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, ResultHierarchy, MyRepository_ImageList, Me.ColorSchema, Me)
+                FormCalcSet = New Cydalio.Win.OLAP.Source.FormCalculatedSet(Me, ResultHierarchy, ImageList16, Me.ColorSchema, Me)
                 Try
-                    FormCalcSet.Dimension = Nothing
-                    FormCalcSet.SetMDX = UCase(MySetMDX)
+                    FormCalcSet.LoadCalculatedSet(New Cydalio.Connectors.Olap.CalculatedSet(ResultHierarchy) With {.Expression = UCase(MySetMDX)})
                     FormCalcSet.ShowDialog(Me)
 
-                    If FormCalcSet.Confirmed Then
-                        tmpCalculatedSet = FormCalcSet.ResultCalculatedSet
+                    If FormCalcSet.DialogOk Then
+                        tmpCalculatedSet = FormCalcSet.CalculatedSet
                     End If
                 Finally
                     If Not FormCalcSet Is Nothing Then
@@ -234,10 +233,10 @@ Partial Public Class AdomdPivotTable
                 End Try
 
                 If Not tmpCalculatedSet Is Nothing Then
-                    ResultHierarchy.Add(tmpCalculatedSet)
+                    ResultHierarchy.AddCalculatedSet(tmpCalculatedSet)
                 End If
 
-            Case PivotTableOperations.ExportNamedSet
+            Case PivotTableOperations.ExportNamedSet_Local
                 NamedSetGroup = Nothing
                 NamedSet = Nothing
 
@@ -247,16 +246,15 @@ Partial Public Class AdomdPivotTable
                 ' wrapped in a new one.
                 Hierarchies.Add(ResultHierarchy)
 
-                FormNamedSet = New Cydalio.Win.OLAP.Source.FormNamedSet(Me, Me.Cube, MyRepository_ImageList, Me.ColorSchema, Me)
+                FormNamedSet = New Cydalio.Win.OLAP.Source.FormNamedSet(Me, Me.Cube, ImageList16, Me.ColorSchema, Me)
                 Try
-                    FormNamedSet.Dimension = Nothing
                     FormNamedSet.Hierarchies = Hierarchies
-                    FormNamedSet.SetMDX = UCase(MySetMDX)
+                    FormNamedSet.SetExpression = UCase(MySetMDX)
                     FormNamedSet.ShowDialog(Me)
 
-                    If FormNamedSet.Confirmed Then
-                        NamedSetGroup = FormNamedSet.ResultNamedSetGroup
-                        NamedSet = FormNamedSet.ResultNamedSet
+                    If FormNamedSet.DialogOk Then
+                        NamedSetGroup = FormNamedSet.NamedSetGroup
+                        NamedSet = FormNamedSet.NamedSet
                     End If
                 Finally
                     If Not FormNamedSet Is Nothing Then
@@ -268,7 +266,7 @@ Partial Public Class AdomdPivotTable
                 ' Cancelling leaves the repository unchanged.
                 If Not NamedSetGroup Is Nothing Then
                     If Not NamedSet Is Nothing Then
-                        NamedSetGroup.Add(NamedSet)
+                        NamedSetGroup.CreateNamedSet(NamedSet)
                     End If
                 End If
         End Select

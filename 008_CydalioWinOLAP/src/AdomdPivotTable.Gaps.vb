@@ -557,7 +557,8 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
     ''' distribution analysis is run over the grid or taken off it, a calculated member or set is created, edited or
-    ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed or moved; the rest go to the base table.
+    ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed or moved, a hierarchy's set is
+    ''' exported to the local object store; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
         Select Case MyOperation
@@ -605,6 +606,8 @@ Partial Public Class AdomdPivotTable
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.CalculatedSet_Create, PivotTableOperations.CalculatedSet_Edit, PivotTableOperations.CalculatedSet_Remove
                 Me.DoCalculatedSetOperation(MyOperation, MyObject)
+            Case PivotTableOperations.ExportCalculatedSet_Local, PivotTableOperations.ExportNamedSet_Local
+                Me.OnExportSet_MyRepository(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
             Case PivotTableOperations.RemoveSubcube, PivotTableOperations.ReplaceSubcube

@@ -1,12 +1,15 @@
 Imports System.Linq
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports C1.Win.C1Ribbon
+Imports Cydalio.ClearView
 Imports Cydalio.Win.OLAP.Source
 Imports Xunit
 
 ''' <summary>
 ''' The calculations of a pivot's hierarchy, from its button in the Home tab's Pivot Data Row Axis and Column Axis groups,
-''' on the pivot of Sales Amount and Quantity by product category designed from New Report Olap.
+''' on the pivot of Sales Amount and Quantity by product category designed from New Report Olap: a calculated measure,
+''' a calculated set, and a named set exported to the local object store and used again from the MDX designer's Sets.
 ''' </summary>
 Public Class CalculatedMemberTests
     Inherits CubeWindowTests
@@ -72,6 +75,70 @@ Public Class CalculatedMemberTests
             HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Set", "Remove", "Top Two").PerformClick()
             Wait()
             Assert.Equal(MyFirst, Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>Clicks the dialog's item (MyOpen opens a modal dialog of type T) and acts in that dialog while it is shown.</summary>
+    Private Sub InDialog(Of T As Form)(ByVal MyOpen As Action, ByVal MyWork As Action(Of T))
+        WhenShown(MyWork)
+        MyOpen()
+    End Sub
+
+    <Fact>
+    Public Sub ASetExportedToTheLocalStoreIsOfferedAgainInTheBrowsersSets()
+        Dim MyGroup As String = "Group " & mvarSourceName
+        Dim MySet As String = "Categories " & mvarSourceName
+        Try
+            DesignSamplePivot()
+            Dim MyExport As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Repository", "My Repository", "Named Set...")
+            WithDialog(Of FormNamedSet)(AddressOf MyExport.PerformClick,
+                Sub(d)
+                    DialogItem(d, "TextBoxMemberName").Text = MySet
+                    Dim MyWarning As String = Nothing
+                    DAXEditorTests.WhileShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                                              Sub(f)
+                                                  MyWarning = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                                                  f.Close()
+                                              End Sub, AddressOf StatusButton(d, "ButtonOK").PerformClick)
+                    Assert.Equal("Select the group to which this named set will be added.", MyWarning)
+                    InDialog(Of DialogSelectNamedSetGroups)(AddressOf CType(DialogItem(d, "ButtonSelectGroup"), C1.Win.C1InputPanel.InputButton).PerformClick,
+                        Sub(g)
+                            InDialog(Of DialogNamedSetGroup)(AddressOf CType(Member(g, "RBCreateMeasureGroup"), RibbonButton).PerformClick,
+                                Sub(n)
+                                    DialogItem(n, "txtItemName").Text = MyGroup
+                                    StatusButton(n, "ButtonOK").PerformClick()
+                                End Sub)
+                            Dim MyList As ListView = CType(Member(g, "lvSelectDataSource"), ListView)
+                            Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = MyGroup).Bounds
+                            Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                            StatusButton(g, "ButtonOK").PerformClick()
+                        End Sub)
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Assert.Contains(MySet, IO.File.ReadAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PowerPanels", "SolutionObjects.Cydalio")))
+
+            ' a new report designed from New Report Olap takes the set from the designer's Sets page to its rows
+            Dim MyNewReport As RibbonButton = CType(Member(mvarWindow, "RBNewReportOlap1"), RibbonButton)
+            WithDialog(Of Cydalio.Win.Connection.DialogSelectDataSource)(AddressOf MyNewReport.PerformClick,
+                Sub(d)
+                    Dim MyList As ListView = CType(Member(d, "lvSelectDataSource"), ListView)
+                    Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName).Bounds
+                    Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                    WhenShown(Of PowerMDXDesigner)(
+                        Sub(m)
+                            Dim MyBrowsers As List(Of DimOlapReport) = FindAll(Of DimOlapReport)(m)
+                            AddTo(MyBrowsers(1), "Sales Amount", "MenuAddToColumns", "Sales Amount")
+                            Assert.NotNull(FindNode(MyBrowsers(2).Nodes, Function(n) n.Text = MySet))
+                            Drag(MyBrowsers(2), MySet, FindAll(Of DataOlapReport)(m).Single(Function(l) l.DataType = DataOlapReportEnum.RowData))
+                            CType(Member(m, "ButtonOK"), RibbonButton).PerformClick()
+                        End Sub)
+                    CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            Wait()
+            Assert.Contains("AS" & vbLf & "'[PRODUCT].[PRODUCT].[CATEGORY].MEMBERS", CStr(mvarWindow.PivotTable.ParserBuilder).Replace(vbCr, ""))
+            Assert.Equal({"Category|Sales Amount", "Bikes|92,100.00", "Accessories|1,821.00", "Clothing|1,250.00"}, Cells())
         Finally
             Unregister()
         End Try

@@ -158,7 +158,7 @@ Partial Public Class Parser
                         ' Global named sets get no WithExpression; only other scopes carry their
                         ' expression on the member.
                         MySwitch = Not (MyNamedSet.SetScope = NamedSetScopeType.Global)
-                        If MySwitch Then MyFunction = MyNamedSet.SetExpression
+                        If MySwitch Then MyFunction = MyNamedSet.WithSetExpression
                     End If
                 Case Else
 

@@ -155,15 +155,15 @@ Namespace Win.OLAP
         End Sub
 
         ''' <summary>
-        ''' The cube's named sets.
+        ''' The cube's named sets: the server's, and the user's own as the local object store holds them now (read again).
         ''' </summary>
         Protected Sub LoadNamedSetNodes(ByVal MyNode As TreeNode)
             If MyNode Is Nothing OrElse mvarCube Is Nothing Then Exit Sub
             MyNode.Nodes.Clear()
             ' NamedSets lists the server's named sets once they are loaded, which asking for their groups does.
             If mvarCube.ServerNamedSetGroups Is Nothing Then Exit Sub
-            MyNode.Tag = mvarCube.NamedSets(False)
-            For Each MyNamedSet As NamedSet In mvarCube.NamedSets(False)
+            MyNode.Tag = mvarCube.NamedSets(True)
+            For Each MyNamedSet As NamedSet In CType(MyNode.Tag, NamedSets)
                 Dim MySetNode As New TreeNode(MyNamedSet.ToString(), 92, 92)
                 MySetNode.Tag = MyNamedSet
                 MyNode.Nodes.Add(MySetNode)

@@ -159,8 +159,8 @@ Namespace Win.OLAP.Source
 
             MyString = String.Empty
 
-            ' Joins the dependent hierarchy names with commas, e.g. hierarchies A and B give
-            ' "A,B". An empty or missing list gives an empty string.
+            ' Joins the dependent hierarchies' unique names with commas, e.g. [A].[A] and [B].[B] give
+            ' "[A].[A],[B].[B]", as NamedSet.Heirarchies reads them back. An empty or missing list gives an empty string.
             If Not TextBoxParentMember.Tag Is Nothing Then
                 myHierarchies = TryCast(TextBoxParentMember.Tag, Hierarchies)
                 If Not myHierarchies Is Nothing AndAlso myHierarchies.Count > 0 Then
@@ -168,7 +168,7 @@ Namespace Win.OLAP.Source
                         If Not String.IsNullOrEmpty(MyString) Then
                             MyString &= ","
                         End If
-                        MyString &= h.Name
+                        MyString &= h.UniqueName
                     Next
                 End If
             End If
