@@ -558,7 +558,7 @@ Partial Public Class AdomdPivotTable
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
     ''' distribution analysis is run over the grid or taken off it, a calculated member or set is created, edited or
     ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed or moved, a hierarchy's set is
-    ''' exported to the local object store; the rest go to the base table.
+    ''' exported to the local object store, a function is put on a hierarchy; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
         Select Case MyOperation
@@ -608,6 +608,8 @@ Partial Public Class AdomdPivotTable
                 Me.DoCalculatedSetOperation(MyOperation, MyObject)
             Case PivotTableOperations.ExportCalculatedSet_Local, PivotTableOperations.ExportNamedSet_Local
                 Me.OnExportSet_MyRepository(MyOperation, MyObject)
+            Case PivotTableOperations.HierarchyFunction_Add
+                Me.DoHierarchyFunctionOperation(MyOperation, MyObject)
             Case PivotTableOperations.RemoveFilter, PivotTableOperations.ClearReportFilter
                 Me.RemoveFilter(MyObject)
             Case PivotTableOperations.RemoveSubcube, PivotTableOperations.ReplaceSubcube

@@ -9,7 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' The calculations of a pivot's hierarchy, from its button in the Home tab's Pivot Data Row Axis and Column Axis groups,
 ''' on the pivot of Sales Amount and Quantity by product category designed from New Report Olap: a calculated measure,
-''' a calculated set, and a named set exported to the local object store and used again from the MDX designer's Sets.
+''' a calculated set, a function (TopCount) on the hierarchy, and a named set exported to the local object store and
+''' used again from the MDX designer's Sets.
 ''' </summary>
 Public Class CalculatedMemberTests
     Inherits CubeWindowTests
@@ -139,6 +140,33 @@ Public Class CalculatedMemberTests
             Wait()
             Assert.Contains("AS" & vbLf & "'[PRODUCT].[PRODUCT].[CATEGORY].MEMBERS", CStr(mvarWindow.PivotTable.ParserBuilder).Replace(vbCr, ""))
             Assert.Equal({"Category|Sales Amount", "Bikes|92,100.00", "Accessories|1,821.00", "Clothing|1,250.00"}, Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AHierarchyFunctionKeepsTheTopMembersOfItsAxis()
+        Try
+            DesignSamplePivot()
+            Dim MyFirst As String() = Cells()
+            Dim MyNew As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Functions", "New...")
+            ' a dialog left with Cancel changes nothing
+            WithDialog(Of FormFunctions)(AddressOf MyNew.PerformClick, Sub(d) StatusButton(d, "ButtonCancel").PerformClick())
+            Wait()
+            Assert.Equal(MyFirst, Cells())
+            WithDialog(Of FormFunctions)(AddressOf MyNew.PerformClick,
+                Sub(d)
+                    Dim MyFunctions As C1.Win.C1InputPanel.InputComboBox = CType(DialogItem(d, "ComboBoxFunction"), C1.Win.C1InputPanel.InputComboBox)
+                    MyFunctions.SelectedIndex = MyFunctions.Items.IndexOf(MyFunctions.Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(o) o.Text = "TopCount"))
+                    Assert.Equal("Sales Amount", DialogItem(d, "TextBoxMeasure").Text)
+                    CType(DialogItem(d, "txtValue"), C1.Win.C1InputPanel.InputNumericBox).Value = 2D
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Wait()
+            ' the two best-selling categories, as the query's TopCount gives them
+            Assert.Equal(MyFirst.Take(3), Cells())
+            Assert.Contains("TopCount", CStr(mvarWindow.PivotTable.ParserBuilder))
         Finally
             Unregister()
         End Try
