@@ -312,7 +312,11 @@ Namespace C1.Win.C1Command
                     If mOwner Is Nothing Then Return
                     If Parent IsNot Nothing Then Parent.Controls.Remove(Me)
                     MyBase.Visible = True
+                    ' The page shown stays selected: Mono's tab control keeps the selected index, so a page put back
+                    ' before it was taken as selected while the other page stayed on screen.
+                    Dim MySelected As TabPage = mOwner.SelectedTab
                     mOwner.TabPages.Insert(Math.Min(mIndex, mOwner.TabPages.Count), Me)
+                    If MySelected IsNot Nothing Then mOwner.SelectedTab = MySelected
                 Else
                     mOwner = TryCast(Parent, TabControl)
                     If mOwner IsNot Nothing Then

@@ -77,7 +77,9 @@ Public Class PivotFilterTests
             Wait()
             Assert.Equal({"Bikes|6,900.00|5", "Accessories|726.00|30"}, Cells())
 
+            ' The Filter Explorer's tab, put back in the right dock, takes the Cube Explorer's place on screen.
             CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
+            Assert.False(mvarWindow.CubeObjectsExplorer.IsVisible)
             Assert.Equal({"Germany|True", "All|False"}, Filters())
             ClickFilter(0)
             Wait()
