@@ -169,7 +169,7 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' A hierarchy's ribbon menu (the window's Pivot Data Row Axis and Column Axis groups): its axis shows it alone
     ''' (isolate), loses it (remove), or shows it one place up or left (top-left) or down or right (bottom-right); the
-    ''' table runs again.
+    ''' table runs its builder again, a step of its history.
     ''' </summary>
     Private Sub DoHierarchyOperation(ByVal MyOperation As PivotTableOperations, ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy)
         Dim MyAxis As Cydalio.Olap.Data.PivotAxisIndex = Me.GetTableAxisIndex(MyHierarchy)
@@ -193,8 +193,7 @@ Partial Public Class AdomdPivotTable
                 MyParser.OrganizeHierarchies(MyNames)
         End Select
         MyParser.PrepareMdx(MyAxis, False)
-        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
-        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+        Me.ExecuteQuery(mvarParserBuilder)
     End Sub
 
     ''' <summary>The parser of the table's query for an axis: the columns' or the rows'.</summary>
