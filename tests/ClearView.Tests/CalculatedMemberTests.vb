@@ -64,7 +64,7 @@ Public Class CalculatedMemberTests
     End Sub
 
     <Fact>
-    Public Sub ANewCalculatedSetTakesItsRowsAndIsRemovedAgain()
+    Public Sub ANewCalculatedSetTakesItsRowsIsEditedAndRemovedAgain()
         Try
             DesignSamplePivot()
             Dim MyFirst As String() = Cells()
@@ -73,6 +73,14 @@ Public Class CalculatedMemberTests
             Wait()
             ' the categories, then the set's two best sellers, as the query's WITH SET gives them
             Assert.Equal(MyFirst.Concat({"Bikes|92,100.00|68", "Accessories|1,821.00|69"}), Cells())
+            Dim MyEdit As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Set", "Edit", "Top Two")
+            WithDialog(Of FormCalculatedSet)(AddressOf MyEdit.PerformClick,
+                Sub(d)
+                    CType(Member(d, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand = "TopCount([Product].[Product].[Category].Members, 1, [Measures].[Sales Amount])"
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Wait()
+            Assert.Equal(MyFirst.Concat({"Bikes|92,100.00|68"}), Cells())
             HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Set", "Remove", "Top Two").PerformClick()
             Wait()
             Assert.Equal(MyFirst, Cells())
@@ -167,6 +175,45 @@ Public Class CalculatedMemberTests
             ' the two best-selling categories, as the query's TopCount gives them
             Assert.Equal(MyFirst.Take(3), Cells())
             Assert.Contains("TopCount", CStr(mvarWindow.PivotTable.ParserBuilder))
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ACalculatedMemberOfTheRowsIsEditedAndRemovedFromItsMenus()
+        Try
+            DesignSamplePivot()
+            Dim MyFirst As String() = Cells()
+            Dim MyNew As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Members", "New...")
+            WithDialog(Of DialogPivotCalculatedMember)(AddressOf MyNew.PerformClick,
+                Sub(d)
+                    WhenShown(Of DialogSelectFilterMembers)(
+                        Sub(p)
+                            Dim MyTree As TreeView = CType(Member(p, "tvAvailableMembers"), TreeView)
+                            Dim MyLevel As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Category")
+                            MyLevel.Expand()
+                            MyTree.SelectedNode = MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Bikes")
+                            StatusButton(p, "ButtonOK").PerformClick()
+                        End Sub)
+                    CType(DialogItem(d, "ButtonChange"), C1.Win.C1InputPanel.InputButton).PerformClick()
+                    DialogItem(d, "TextBoxMemberName").Text = "Bikes Twice"
+                    CType(Member(d, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand = "[Product].[Product].[Category].&[Bikes] * 2"
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Wait()
+            Assert.Equal(MyFirst.Concat({"Bikes Twice|184,200.00|136"}), Cells())
+            Dim MyEdit As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Members", "Edit", "Bikes Twice")
+            WithDialog(Of DialogPivotCalculatedMember)(AddressOf MyEdit.PerformClick,
+                Sub(d)
+                    CType(Member(d, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand = "[Product].[Product].[Category].&[Bikes] * 3"
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Wait()
+            Assert.Equal(MyFirst.Concat({"Bikes Twice|276,300.00|204"}), Cells())
+            HierarchyItem("RGPivotDataRowAxis", "Product", "Calculated Members", "Remove", "Bikes Twice").PerformClick()
+            Wait()
+            Assert.Equal(MyFirst, Cells())
         Finally
             Unregister()
         End Try

@@ -190,7 +190,7 @@ Namespace OlapParser
 			For Each MyParserObject In mvarParserObjects
 
 				' The type test is exact, so subclasses of CalculatedMember do not match.
-				If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(c.CalculatedMember) AndAlso MyParserObject.ParserHierarchy IsNot Nothing AndAlso MyParserObject.ParserHierarchy.Name = MyCalculatedMember.Hierarchy.Name Then
+				If MyParserObject.ServerObject IsNot Nothing AndAlso MyParserObject.ServerObject.GetType() Is GetType(c.CalculatedMember) AndAlso MyParserObject.ParserHierarchy IsNot Nothing AndAlso MyParserObject.ParserHierarchy.UniqueName = MyCalculatedMember.Hierarchy.UniqueName Then
 
 					If DirectCast(MyParserObject.ServerObject, c.CalculatedMember).Name = MyCalculatedMember.Name Then
 

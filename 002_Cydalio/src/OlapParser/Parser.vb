@@ -245,7 +245,7 @@ Partial Public Class Parser
                     If myParserObject.Type = ParserObjectEnum.CalculatedMember Then
                         ' This is an exact type check, so objects of a type derived from
                         ' CalculatedMember are left out even when flagged as calculated members.
-                        If myParserObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
+                        If myParserObject.ServerObject IsNot Nothing AndAlso myParserObject.ServerObject.GetType() Is GetType(Cydalio.Connectors.Olap.CalculatedMember) Then
                             myCalculatedMembers.Add(CType(myParserObject.ServerObject, Cydalio.Connectors.Olap.CalculatedMember))
                         End If
                     End If
