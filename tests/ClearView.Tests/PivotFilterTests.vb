@@ -18,10 +18,22 @@ Imports Xunit
 Public Class PivotFilterTests
     Inherits CubeWindowTests
 
+    ''' <summary>The designed pivot's rows: the cube file's sums of Sales Amount and Quantity by product category.</summary>
+    Private Shared ReadOnly mvarDesigned As String() = {"Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}
+
     Private Function Cells(Optional ByVal MyTable As Cydalio.Win.OLAP.PivotTable = Nothing) As String()
         If MyTable Is Nothing Then MyTable = mvarWindow.PivotTable
         Return Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
     End Function
+
+    ''' <summary>The table shows those rows once the window has run its queries (five waits at most: a loaded machine takes longer than one).</summary>
+    Private Sub AssertRows(ByVal MyRows As String(), Optional ByVal MyTable As Cydalio.Win.OLAP.PivotTable = Nothing)
+        For i As Integer = 1 To 5
+            Wait()
+            If Cells(MyTable).SequenceEqual(MyRows) Then Exit For
+        Next
+        Assert.Equal(MyRows, Cells(MyTable))
+    End Sub
 
     ''' <summary>The Filter Explorer's filters: caption, and whether the user set it.</summary>
     Private Function Filters() As String()
@@ -57,33 +69,29 @@ Public Class PivotFilterTests
     Public Sub AFilterAddedFromTheCubeExplorerSlicesTheGridTheRibbonReplacesItAndTheFilterExplorerTakesItOff()
         Try
             DesignSamplePivot()
-            Dim MyDesigned As String() = Cells()
-            Assert.Equal({"Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}, MyDesigned)
+            AssertRows(mvarDesigned)
 
             CType(Member(mvarWindow, "RSBCubeExplorer"), RibbonSplitButton).PerformClick()
             Dim MyBrowser As Cydalio.Win.OLAP.CubeObjectsSource = FindAll(Of Cydalio.Win.OLAP.CubeObjectsSource)(mvarWindow.CubeObjectsExplorer).First()
             MyBrowser.ExpandAll()
             Raise(MyBrowser, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(FindNode(MyBrowser.Nodes, Function(n) n.Text = "France"), MouseButtons.Right, 1, 3, 3))
             MyBrowser.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Add to Filter Area").DropDownItems(0).PerformClick()
-            Wait()
             ' The French stores' facts alone: 87,545 of sales in all.
-            Assert.Equal({"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}, Cells())
+            AssertRows({"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"})
 
             ' The Home tab's Pivot Data Filter Axis group shows the filter; its Organize Members puts Germany in its place.
             Dim MyFilter As RibbonSplitButton = CType(Member(mvarWindow, "RGPivotDataFilterAxis"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
             Assert.Equal("France", MyFilter.Text)
             Dim MyOrganize As RibbonButton = MyFilter.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Organize Members")
             WithDialog(Of Cydalio.Win.OLAP.Source.DialogSelectFilterMembers)(AddressOf MyOrganize.PerformClick, Sub(d) PickCountry(d, "Germany"))
-            Wait()
-            Assert.Equal({"Bikes|6,900.00|5", "Accessories|726.00|30"}, Cells())
+            AssertRows({"Bikes|6,900.00|5", "Accessories|726.00|30"})
 
             ' The Filter Explorer's tab, put back in the right dock, takes the Cube Explorer's place on screen.
             CType(Member(mvarWindow, "RSBFilterExplorer"), RibbonSplitButton).PerformClick()
             Assert.False(mvarWindow.CubeObjectsExplorer.IsVisible)
             Assert.Equal({"Germany|True", "All|False"}, Filters())
             ClickFilter(0)
-            Wait()
-            Assert.Equal(MyDesigned, Cells())
+            AssertRows(mvarDesigned)
             Assert.Equal({"All|False", "All|False"}, Filters())
         Finally
             Unregister()
@@ -94,7 +102,7 @@ Public Class PivotFilterTests
     Public Sub ASubcubeFromTheMdxBuilderBoundsTheGridAndTheRibbonTakesItOff()
         Try
             DesignSamplePivot()
-            Dim MyDesigned As String() = Cells()
+            AssertRows(mvarDesigned)
             ' The MDX Builder opens the pivot's design: Germany dragged onto its subcube.
             Dim MyBuilder As RibbonButton = CType(Member(mvarWindow, "RBMDXBuilder"), RibbonButton)
             WithDialog(Of PowerMDXDesigner)(AddressOf MyBuilder.PerformClick,
@@ -104,15 +112,13 @@ Public Class PivotFilterTests
                     Drag(MyDimensions, "Germany", FindAll(Of DataOlapReport)(m).Single(Function(l) l.DataType = DataOlapReportEnum.SubcubeData))
                     CType(Member(m, "ButtonOK"), RibbonButton).PerformClick()
                 End Sub)
-            Wait()
             ' The Berlin store's facts alone.
-            Assert.Equal({"Bikes|6,900.00|5", "Accessories|726.00|30"}, Cells())
+            AssertRows({"Bikes|6,900.00|5", "Accessories|726.00|30"})
 
             ' The Data tab's Pivot Data Subcube group shows the subcube's hierarchy; its Remove takes it off.
             Dim MySubcube As RibbonSplitButton = CType(Member(mvarWindow, "RGPivotDataSubcube"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
             MySubcube.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Remove").PerformClick()
-            Wait()
-            Assert.Equal(MyDesigned, Cells())
+            AssertRows(mvarDesigned)
             Assert.Empty(CType(Member(mvarWindow, "RGPivotDataSubcube"), RibbonGroup).Items.OfType(Of RibbonSplitButton)())
         Finally
             Unregister()
@@ -149,14 +155,12 @@ Public Class PivotFilterTests
                         End Sub)
                     CType(Member(f, "ButtonOK"), RibbonButton).PerformClick()
                 End Sub)
-            Wait()
-            Assert.Equal({"Bikes|92,100.00|68"}, Cells())
+            AssertRows({"Bikes|92,100.00|68"})
 
             ' The road bikes' facts alone now (11 rows: 39,600 of sales, 33 sold): Connect To Cube reads the cube again.
             WriteCube(MyFile, "BK-R")
             CType(Member(mvarWindow, "RSBConnectToCube"), RibbonSplitButton).PerformClick()
-            Wait()
-            Assert.Equal({"Bikes|39,600.00|33"}, Cells())
+            AssertRows({"Bikes|39,600.00|33"})
         Finally
             Unregister()
             File.Delete(MyFile)
@@ -186,8 +190,8 @@ Public Class PivotFilterTests
             Wait()
             Dim MySecond As Cydalio.Win.OLAP.PivotTable = Assert.IsAssignableFrom(Of Cydalio.Win.OLAP.PivotTable)(MyPanel.Controls(0))
             Assert.NotSame(MyFirst, MySecond)
-            Dim MyDesigned As String() = Cells(MyFirst)
-            Assert.Equal(MyDesigned, Cells(MySecond))
+            AssertRows(mvarDesigned, MyFirst)
+            AssertRows(mvarDesigned, MySecond)
 
             ' With cascading allowed, a click on the Store filter asks for its members and every pivot takes them.
             Dim MyCascading As RibbonCheckBox = CType(Member(mvarWindow, "RCBWindowAllowCascading"), RibbonCheckBox)
@@ -198,18 +202,16 @@ Public Class PivotFilterTests
             Dim MyStore As Integer = Enumerable.Range(0, MySource.Rows.Count).Single(Function(r) CType(MySource.GetUserData(r, 0), Cydalio.Olap.Data.PivotFilter).Heirarchy.UniqueName = "[Store].[Geography]")
             WithDialog(Of Cydalio.Win.OLAP.Source.DialogSelectFilterMembers)(Sub() ClickFilter(MyStore),
                 Sub(d) PickCountry(d, "France"))
-            Wait()
             Dim MyFrance As String() = {"Bikes|85,200.00|63", "Accessories|1,095.00|39", "Clothing|1,250.00|25"}
-            Assert.Equal(MyFrance, Cells(MyFirst))
-            Assert.Equal(MyFrance, Cells(MySecond))
+            AssertRows(MyFrance, MyFirst)
+            AssertRows(MyFrance, MySecond)
 
             ' The Report Filters group shows the filter; its Remove takes it off every pivot.
             Dim MyFilter As RibbonSplitButton = CType(Member(mvarWindow, "RGReportFilters"), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single()
             Assert.Equal("France", MyFilter.Text)
             MyFilter.Items.OfType(Of RibbonButton)().Single(Function(b) b.Text = "Remove").PerformClick()
-            Wait()
-            Assert.Equal(MyDesigned, Cells(MyFirst))
-            Assert.Equal(MyDesigned, Cells(MySecond))
+            AssertRows(mvarDesigned, MyFirst)
+            AssertRows(mvarDesigned, MySecond)
             Assert.Empty(CType(Member(mvarWindow, "RGReportFilters"), RibbonGroup).Items.OfType(Of RibbonSplitButton)())
         Finally
             Unregister()
