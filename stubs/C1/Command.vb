@@ -228,10 +228,18 @@ Namespace C1.Win.C1Command
             End Sub
         End Class
 
+        ''' <summary>
+        ''' Removing the selected last page while a control on it has the focus moves the focus here before Mono's
+        ''' TabControl moves its index off that page, and its OnEnter then reads the page that is gone (the removal
+        ''' stopped there, the index stayed past the last page, and the window's Close left the tab unusable).
+        ''' </summary>
+        Protected Overrides Sub OnEnter(e As EventArgs)
+            If SelectedIndex >= TabCount Then Return
+            MyBase.OnEnter(e)
+        End Sub
+
         Public Shadows Property SelectedTab As C1DockingTabPage
             Get
-                ' Mono's TabControl keeps the index of a removed last page (the window's Close): no page is selected then.
-                If SelectedIndex >= TabCount Then Return Nothing
                 Return TryCast(MyBase.SelectedTab, C1DockingTabPage)
             End Get
             Set(value As C1DockingTabPage)

@@ -164,6 +164,7 @@ Public Class SqlServerTests
             Dim MyTable As SQLTable = mvarWindow.SQLTable
             Dim MyCells As String() = Cells(MyTable)
             Assert.Contains("9550", MyCells)
+            Assert.Equal(String.Empty, CType(Member(mvarWindow, "SBPanelStatus"), C1.Win.C1Ribbon.RibbonLabel).Text)
             Dim MySave As C1.Win.C1Ribbon.RibbonButton = CType(Member(mvarWindow, "RBSave"), C1.Win.C1Ribbon.RibbonButton)
             WithDialog(Of DialogSave)(AddressOf MySave.PerformClick,
                 Sub(d)

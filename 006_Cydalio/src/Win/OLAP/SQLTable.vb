@@ -691,12 +691,13 @@ Namespace Win.OLAP
                 End If
 
                 If Not mvarDBDatabase Is Nothing Then
-                    ' OnQueryExecuting is raised before ExecuteAsReader and OnQueryStarted after
-                    ' it returns. The loading and completion events come from the OnShowResults
+                    ' OnQueryStarted and OnQueryExecuting are raised before ExecuteAsReader (raised
+                    ' after it, the start left the window's status on "Analyzing query..." once the
+                    ' run had ended). The loading and completion events come from the OnShowResults
                     ' handler.
+                    OnPropertyChanged(Me, SQLTableEvents.OnQueryStarted, Nothing)
                     OnPropertyChanged(Me, SQLTableEvents.OnQueryExecuting, Nothing)
                     mvarDBDatabase.ExecuteAsReader(mvarSQL)
-                    OnPropertyChanged(Me, SQLTableEvents.OnQueryStarted, Nothing)
                 End If
             Catch ex As Exception
 
