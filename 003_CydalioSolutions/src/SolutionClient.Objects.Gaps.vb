@@ -4,7 +4,7 @@ Imports Cydalio.Connectors.Olap
 ''' The user's own named sets kept in the local object store (SolutionObjects.Cydalio, SolutionObjectsClient), which a
 ''' cube's server asks for through the solution's OlapClient (its RegisteredObjectsEvent): a cube's user named set
 ''' groups are read from it with their sets, and a new group or named set is written into it and joins its cube's
-''' groups. The first commit's handlers (SolutionClient.8, .9, .10.Objects, left out) rest on an objects API no class
+''' groups; a hierarchy's calculated sets are read from it, and one added to the hierarchy is written into it. The first commit's handlers (SolutionClient.8, .9, .10.Objects, left out) rest on an objects API no class
 ''' holds, and nothing attached them.
 ''' </summary>
 Partial Public Class SolutionClient
@@ -39,6 +39,20 @@ Partial Public Class SolutionClient
                 MySolutionGroup.SolutionNamedSets.Add(New SolutionNamedSet(MySolutionGroup, MyNamedSet.Name) With {.Expression = MyNamedSet.SetExpression, .SetDimensions = MyNamedSet.SetDimensions})
                 Me.SolutionObjectsClient.SaveDocument()
                 MyNamedSet.NamedSetGroup.NamedSets(False).Add(MyNamedSet)
+            Case MyKind = SolutionObjectsEnum.GetCalculatedMembers AndAlso TypeOf MyData Is CalculatedSets
+                Dim MySets As CalculatedSets = CType(MyData, CalculatedSets)
+                Dim MySolutionHierarchy As SolutionHierarchy = Me.SolutionObjectsClient.SolutionHierarchy(MySets.Hierarchy)
+                If MySolutionHierarchy Is Nothing Then Exit Select
+                MySets.Clear()
+                For Each MySolutionSet As SolutionSet In MySolutionHierarchy.SolutionSets
+                    MySets.Add(MySolutionSet.GetCalculatedSet(MySets.Hierarchy))
+                Next
+            Case MyKind = SolutionObjectsEnum.AddMeasure AndAlso TypeOf MyData Is CalculatedSet
+                Dim MySet As CalculatedSet = CType(MyData, CalculatedSet)
+                Dim MySolutionHierarchy As SolutionHierarchy = Me.SolutionObjectsClient.SolutionHierarchy(MySet.Heirarchy)
+                If MySolutionHierarchy Is Nothing Then Exit Select
+                MySolutionHierarchy.SolutionSets.Add(New SolutionSet(MySolutionHierarchy, MySet.Name) With {.Expression = MySet.Expression})
+                Me.SolutionObjectsClient.SaveDocument()
         End Select
         RaiseEvent RegisteredObjectsEvent(MySender, MyKind, MyData)
     End Sub

@@ -219,4 +219,23 @@ Public Class CalculatedMemberTests
         End Try
     End Sub
 
+    ''' <summary>The dialog opens on the set the axis shows; the set, named, is written into SolutionObjects.Cydalio.</summary>
+    <Fact>
+    Public Sub ASetExportedAsACalculatedSetIsKeptInTheLocalStore()
+        Dim MySet As String = "Categories " & mvarSourceName
+        Try
+            DesignSamplePivot()
+            Dim MyExport As RibbonItem = HierarchyItem("RGPivotDataRowAxis", "Product", "Repository", "My Repository", "Calculated Set...")
+            WithDialog(Of FormCalculatedSet)(AddressOf MyExport.PerformClick,
+                Sub(d)
+                    Assert.Equal("[PRODUCT].[PRODUCT].[CATEGORY].MEMBERS|", CType(Member(d, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).MdxCommand)
+                    DialogItem(d, "TextBoxMemberName").Text = MySet
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Assert.Contains(MySet, IO.File.ReadAllText(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PowerPanels", "SolutionObjects.Cydalio")))
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
 End Class
