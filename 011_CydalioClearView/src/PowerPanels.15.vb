@@ -187,6 +187,9 @@ Partial Public Class PowerPanels
             Exit Sub
         End If
         oDistributionAnalysis.RangeData = dSegments
+        ' The ranges are as many as the statistics give: each area holds no more than half the values.
+        iLowSegments = Math.Min(iLowSegments, CInt(oStats.Count / 2.0#))
+        iHighSegments = Math.Min(iHighSegments, CInt(oStats.Count / 2.0#))
 
         ' ReDim takes an upper bound, so each array holds exactly the number of segments.
         ReDim aLowColors(iLowSegments - 1)

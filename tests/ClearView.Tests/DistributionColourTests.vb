@@ -7,7 +7,8 @@ Imports Xunit
 
 ''' <summary>
 ''' A measure's new distribution shows its colours in the Distribution tab's pickers, and Run shades its ranges from the
-''' low area colour through the reference colour to the high area colour.
+''' low area colour through the reference colour to the high area colour, with fewer ranges than the segments
+''' chosen where the measure has few values (three categories).
 ''' </summary>
 Public Class DistributionColourTests
     Inherits SampleWindowTests
@@ -15,7 +16,7 @@ Public Class DistributionColourTests
     <Fact>
     Public Sub RunShadesTheHighestRangeInTheHighAreaColour()
         Dim MySource As DataSource = SampleSource()
-        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Date].[Calendar].[Month].MEMBERS} ON ROWS FROM [Sales]"))
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
         Wait()
         Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
         DistributionRibbonTests.ChooseTheMeasureInItsDialog(WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RBDistributionSelected"))
