@@ -28,7 +28,7 @@ Partial Public Class AdomdPivotTable
         Dim MyValue As Double = If(IsNumeric(MyException.Value), CDbl(MyException.Value), 0)
         Dim MyValue2 As Double = If(IsNumeric(MyException.Value2), CDbl(MyException.Value2), 0)
         Dim MyCount As Integer = CInt(Math.Floor(MyValue))
-        If MyConnector = PivotExceptionConnector.TopPercent OrElse MyConnector = PivotExceptionConnector.BottomPercent Then MyCount = CInt(Math.Floor(MyCells.Count * MyValue / 100))
+        If MyConnector = PivotExceptionConnector.TopPercent OrElse MyConnector = PivotExceptionConnector.BottomPercent Then MyCount = CInt(Math.Ceiling(MyCells.Count * MyValue / 100))
         Dim MyStyle As CellStyle = Me.GetExceptionStyle(MyException.MinName, MyException.Font, MyException.ForeColor, MyException.BackColor)
         Dim MyStyle2 As CellStyle = Me.GetExceptionStyle(MyException.MaxName, MyException.Font2, MyException.ForeColor2, MyException.BackColor2)
         MyException.ExceptionCells.Clear()

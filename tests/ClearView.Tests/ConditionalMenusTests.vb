@@ -8,7 +8,7 @@ Imports Xunit
 ''' <summary>
 ''' The Conditional Analysis tab acts on the measure of the selected cell: a Format button shows its cells in that format
 ''' and Remove as the cube formats them, Series gives it data bars in the fill colour picked, and the Conditional Explorer
-''' button lists the cells of its exception.
+''' button lists the cells of its exception (Top 25 Percent of three categories: the first).
 ''' </summary>
 Public Class ConditionalMenusTests
     Inherits SampleWindowTests
@@ -43,12 +43,12 @@ Public Class ConditionalMenusTests
             Assert.Equal(Drawing.Color.Orange.ToArgb(), MyImage.GetPixel(MyCell.Left + 4, MyCell.Top + MyCell.Height \ 2).ToArgb())
         End Using
 
-        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBExceptionTop10Items").PerformClick()
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBExceptionTop25Percent").PerformClick()
         WindowRibbon.Item(Of RibbonButton)(mvarWindow, "rbtnConditionalExplorer").PerformClick()
 
         Assert.True(mvarWindow.ConditionalExplorer.Visible)
-        Assert.Equal(MyTable.Rows.Count - MyTable.Rows.Fixed + 2, mvarWindow.ConditionalExplorer.ExceptionSource.Rows.Count)
-        Assert.Contains("Bikes - Sales Amount", Enumerable.Range(2, MyTable.Rows.Count - MyTable.Rows.Fixed).Select(Function(r) CStr(mvarWindow.ConditionalExplorer.ExceptionSource(r, 1))))
+        Assert.Equal(3, mvarWindow.ConditionalExplorer.ExceptionSource.Rows.Count)
+        Assert.Equal("Bikes - Sales Amount", CStr(mvarWindow.ConditionalExplorer.ExceptionSource(2, 1)))
     End Sub
 
 End Class
