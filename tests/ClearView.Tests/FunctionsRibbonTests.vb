@@ -9,7 +9,8 @@ Imports Xunit
 ''' <summary>
 ''' The main window's insert-function menus (PrepareInsertFunctionMenus, from the window's constructor): a function's
 ''' button adds the function's calculated line beside the data of the report's pivot table, and a second click takes it off;
-''' the sparklines button adds a line whose cells draw each data row's values, and the Sparkline tab (CreateSparklinesMenu)
+''' the sparklines button adds a line whose cells draw each data row's values (its high point marked once the tab's High
+''' is checked), and the Sparkline tab (CreateSparklinesMenu)
 ''' shows that side and sets how its sparkline draws.
 ''' </summary>
 Public Class FunctionsRibbonTests
@@ -72,10 +73,15 @@ Public Class FunctionsRibbonTests
         Assert.Equal(MyColumns.Select(Function(c) CDbl(MyTable.GetCellValue(MyRow, c))).ToArray(), CType(MyData.Data, Double()))
         MyTable.Cols(MyLine).Width = 80
         Dim MyCell As Drawing.Rectangle = MyTable.GetCellRect(MyRow, MyLine)
+        Dim MyHigh As C1.Win.C1Ribbon.RibbonCheckBox = WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonCheckBox)(mvarWindow, "RTBSparklineShowHigh")
+        MyHigh.Checked = True
+        MyHigh.PerformClick()
         Using MyImage As New Drawing.Bitmap(MyTable.Width, MyTable.Height)
             MyTable.DrawToBitmap(MyImage, New Drawing.Rectangle(0, 0, MyTable.Width, MyTable.Height))
-            Dim MyLineColour As Integer = MyTable.SparklineGraph(SparklinePosition.Right, Nothing).SparkLineColor.ToArgb()
-            Assert.Contains(MyLineColour, From x In Enumerable.Range(MyCell.Left, MyCell.Width) From y In Enumerable.Range(MyCell.Top, MyCell.Height) Select MyImage.GetPixel(x, y).ToArgb())
+            Dim MySparkline As SparklineInfo = MyTable.SparklineGraph(SparklinePosition.Right, Nothing)
+            Dim MyPixels As Integer() = (From x In Enumerable.Range(MyCell.Left, MyCell.Width) From y In Enumerable.Range(MyCell.Top, MyCell.Height) Select MyImage.GetPixel(x, y).ToArgb()).ToArray()
+            Assert.Contains(MySparkline.SparkLineColor.ToArgb(), MyPixels)
+            Assert.Contains(MySparkline.HighColor.ToArgb(), MyPixels)
         End Using
     End Sub
 

@@ -54,6 +54,8 @@ Partial Public Class SparklineVB
 
     Sub New(ByRef MySparklineInfo As SparklineInfo)
         mvarSparklineInfo = MySparklineInfo
+        ' Nothing else sets the marker size: a zero size drew no marker and failed the cell's paint.
+        Me.PointSize = New Size(4, 4)
     End Sub
 
 #Region " Private Methods "
