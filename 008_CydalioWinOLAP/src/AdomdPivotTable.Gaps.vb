@@ -294,6 +294,11 @@ Partial Public Class AdomdPivotTable
         Return If(mvarCellSet.Axes.Count > 1, mvarCellSet.Cells(MyColumn, MyRow), mvarCellSet.Cells(MyColumn))
     End Function
 
+    ''' <summary>The grid's columns or rows from the first data line that hold the cell set's lines, in order: the lines an inserted function or sparkline adds (CalculatedRowCol) left out.</summary>
+    Private Function DataLines(ByVal MyLines As Object, ByVal MyStart As Integer) As List(Of Integer)
+        Return Enumerable.Range(MyStart, MyLines.Count - MyStart).Where(Function(i) Not TypeOf MyLines(i).UserData Is CalculatedRowCol).ToList()
+    End Function
+
     Private Function IsCellOfMeasure(ByVal MyRow As Integer, ByVal MyColumn As Integer, ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Boolean
         Dim MyFound As Boolean = False
         For MyAxis As Integer = 0 To Math.Min(mvarCellSet.Axes.Count, 2) - 1
@@ -406,8 +411,9 @@ Partial Public Class AdomdPivotTable
     ''' </summary>
     Public Overrides Function GetPivotGraphData3D(ByVal MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure) As Cydalio.Olap.Data.PivotGraph3DData
         If MyPivotMeasure Is Nothing OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Return Nothing
-        Dim MyColumns As List(Of Integer) = Enumerable.Range(mvarStartColumn, Me.Cols.Count - mvarStartColumn).Where(Function(C) Me.IsCellOfMeasure(0, C - mvarStartColumn, MyPivotMeasure)).ToList()
-        Dim MyRows As Integer = Me.Rows.Count - mvarStartRow
+        Dim MyDataColumns As List(Of Integer) = Me.DataLines(Me.Cols, mvarStartColumn), MyDataRows As List(Of Integer) = Me.DataLines(Me.Rows, mvarStartRow)
+        Dim MyColumns As List(Of Integer) = MyDataColumns.Where(Function(C) Me.IsCellOfMeasure(0, MyDataColumns.IndexOf(C), MyPivotMeasure)).ToList()
+        Dim MyRows As Integer = MyDataRows.Count
         If MyColumns.Count = 0 OrElse MyRows <= 0 Then Return Nothing
         Dim MyData As Cydalio.Olap.Data.PivotGraph3DData = Cydalio.Olap.Data.PivotGraph3DData.CreateInstance()
         MyData.PrepareGraphData(MyColumns.Count, MyRows)
@@ -416,10 +422,10 @@ Partial Public Class AdomdPivotTable
             MyData.DataLabels.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartRow).Select(Function(R) CStr(Me(R, MyColumn)))), MyColumn.ToString(), MyColumn))
         Next
         For MyPoint As Integer = 0 To MyRows - 1
-            Dim MyRow As Integer = mvarStartRow + MyPoint
+            Dim MyRow As Integer = MyDataRows(MyPoint)
             MyData.Legends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyRow))
             For MyIndex As Integer = 0 To MyColumns.Count - 1
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MyIndex) - mvarStartColumn, MyPoint)
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyDataColumns.IndexOf(MyColumns(MyIndex)), MyPoint)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
                 MyData.Data.SetValue(MyValue, MyIndex + 1, MyPoint + 1)
                 MyData.Max = Math.Max(MyData.Max, MyValue)
@@ -437,25 +443,26 @@ Partial Public Class AdomdPivotTable
     Private Sub FillPivotGraphData(ByVal MyPivotGraphData As Cydalio.Olap.Data.PivotGraphData, ByVal MyMeasures As Cydalio.Olap.Data.PivotMeasures, ByVal MySecondary As Boolean)
         If MyMeasures Is Nothing OrElse MyMeasures.Count = 0 OrElse mvarCellSet Is Nothing OrElse mvarCellSet.Axes.Count = 0 Then Exit Sub
         Dim MyColumns As New List(Of Integer)
-        For MyColumn As Integer = mvarStartColumn To Me.Cols.Count - 1
+        Dim MyDataColumns As List(Of Integer) = Me.DataLines(Me.Cols, mvarStartColumn), MyDataRows As List(Of Integer) = Me.DataLines(Me.Rows, mvarStartRow)
+        For Each MyColumn As Integer In MyDataColumns
             For Each MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure In MyMeasures
-                If Me.IsCellOfMeasure(0, MyColumn - mvarStartColumn, MyPivotMeasure) Then
+                If Me.IsCellOfMeasure(0, MyDataColumns.IndexOf(MyColumn), MyPivotMeasure) Then
                     MyColumns.Add(MyColumn)
                     Exit For
                 End If
             Next
         Next
-        Dim MySeriesCount As Integer = Me.Rows.Count - mvarStartRow
+        Dim MySeriesCount As Integer = MyDataRows.Count
         If MyColumns.Count = 0 OrElse MySeriesCount <= 0 Then Exit Sub
         If MySecondary Then MyPivotGraphData.PrepareDataArray2(MySeriesCount, MyColumns.Count) Else MyPivotGraphData.PrepareDataArray(MySeriesCount, MyColumns.Count)
         Dim MyData As Array = If(MySecondary, MyPivotGraphData.Data2, MyPivotGraphData.Data)
         Dim MyLegends As Cydalio.Olap.Data.PivotGraphLabels = If(MySecondary, MyPivotGraphData.Legends2, MyPivotGraphData.Legends)
         Dim MyMin As Double = Double.MaxValue, MyMax As Double = Double.MinValue
         For MySeries As Integer = 0 To MySeriesCount - 1
-            Dim MyRow As Integer = mvarStartRow + MySeries
+            Dim MyRow As Integer = MyDataRows(MySeries)
             MyLegends.Add(New Cydalio.Olap.Data.PivotGraphLabel(String.Join(" - ", Enumerable.Range(0, mvarStartColumn).Select(Function(C) CStr(Me(MyRow, C)))), MyRow.ToString(), MyRow))
             For MyPoint As Integer = 0 To MyColumns.Count - 1
-                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyColumns(MyPoint) - mvarStartColumn, MySeries)
+                Dim MyCell As Microsoft.AnalysisServices.AdomdClient.Cell = Me.CellAt(MyDataColumns.IndexOf(MyColumns(MyPoint)), MySeries)
                 Dim MyValue As Double = If(MyCell.Value IsNot Nothing AndAlso IsNumeric(MyCell.Value), CDbl(MyCell.Value), 0.0)
                 MyData.SetValue(MyValue, MySeries + 1, MyPoint + 1)
                 MyMin = Math.Min(MyMin, MyValue)

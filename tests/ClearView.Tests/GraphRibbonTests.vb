@@ -62,6 +62,24 @@ Public Class GraphRibbonTests
         Assert.True(MyGraph.ChartGroups.Group0.Use3D)
     End Sub
 
+    ''' <summary>A table with a function's column and row beside its data charts its measure's cells only.</summary>
+    <Fact>
+    Public Sub AGraphOfATableWithFunctionLinesChartsOnlyTheMeasuresCells()
+        Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
+        Dim MyRows As Integer = mvarWindow.PivotTable.Rows.Count - mvarWindow.PivotTable.Rows.Fixed
+        For Each MyMode As PivotShowMode In {PivotShowMode.SumsRight, PivotShowMode.SumsBottom}
+            Dim MyButton As RibbonToggleButton = GroupItems(MyRibbon).OfType(Of RibbonSplitButton)().SelectMany(Function(m) m.Items.OfType(Of RibbonToggleButton)()).Single(Function(i) MyMode.Equals(i.Tag))
+            MyButton.Pressed = True
+            MyButton.PerformClick()
+        Next
+
+        RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+
+        Dim MySeries As List(Of C1.Win.C1Chart.ChartDataSeries) = mvarWindow.PivotGraph.ChartGroups.Group0.ChartData.SeriesList.Cast(Of C1.Win.C1Chart.ChartDataSeries)().ToList()
+        Assert.Equal(MyRows, MySeries.Count)
+        Assert.All(MySeries, Sub(s) Assert.Equal(1, s.Y.Length))
+    End Sub
+
     <Fact>
     Public Sub TheSurfaceToggleMakesTheChartedMeasures3DGraphASurface()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
