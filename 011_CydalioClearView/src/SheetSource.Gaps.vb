@@ -216,6 +216,8 @@ Partial Public Class SheetSource
         Dim myHeader As New CPHeader()
         myHeader.Text = GetUniquePanelName()
         myPanel.Text = myHeader.Text
+        ' OnSmartPanelChanged tells panels apart by Name: each new panel has its own, so it becomes current.
+        myPanel.Name = myHeader.Text
         myPanel.CPHeaders.Add(myHeader)
         AddHandler myPanel.DragDrop, AddressOf OnSmartPanelDragDrop
         AddHandler myPanel.DragOver, AddressOf OnSmartPanelDragOver

@@ -11,7 +11,7 @@ Imports Xunit
 ''' The main window's chart ribbon: the Pivot Graph 2D menu (PreparePivotGraph2dMenus, from InitialiseRibbon) charts a
 ''' measure of the report's pivot table in a new panel, the graph holding its values, and the Graph tab's chart type buttons (CreatePieGraphElements,
 ''' CreateColumnGraphElements and the other type builders, from the window's constructor) change that graph's type; the
-''' Pivot Graph 3D menu and the 3D type toggles do the same for a 3D graph.
+''' Pivot Graph 3D menu and the 3D type toggles do the same for a 3D graph, in a panel of its own after a 2D graph's.
 ''' </summary>
 Public Class GraphRibbonTests
     Inherits SampleWindowTests
@@ -84,6 +84,7 @@ Public Class GraphRibbonTests
     Public Sub TheSurfaceToggleMakesTheChartedMeasures3DGraphASurface()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
         Dim MyGraphMenu As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph3D")
+        RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
 
         MyGraphMenu.Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Application.DoEvents()
