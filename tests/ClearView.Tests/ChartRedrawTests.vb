@@ -4,7 +4,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 Imports Xunit
 
-''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type or shows its legend or gridlines.</summary>
+''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type (a stacked bar's axis reaching its whole stack) or shows its legend or gridlines.</summary>
 Public Class ChartRedrawTests
     Inherits SampleWindowTests
 
@@ -22,6 +22,11 @@ Public Class ChartRedrawTests
 
         Assert.Equal(C1.Win.C1Chart.Chart2DTypeEnum.Pie, MyGraph.ChartGroups.Group0.ChartType)
         Assert.True(MyRedraws > 0)
+        MyRedraws = 0
+
+        WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBGraph2dBarStacked").PerformClick()
+
+        Assert.True(MyGraph.ChartArea.AxisY.Max >= Enumerable.Range(mvarWindow.PivotTable.Rows.Fixed, mvarWindow.PivotTable.Rows.Count - mvarWindow.PivotTable.Rows.Fixed).Sum(Function(r) CDbl(mvarWindow.PivotTable.GetCellValue(r, mvarWindow.PivotTable.Cols.Fixed))))
         MyRedraws = 0
 
         WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBLegendVisible").PerformClick()

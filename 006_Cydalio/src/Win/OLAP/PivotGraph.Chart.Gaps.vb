@@ -138,6 +138,11 @@ Namespace Win.OLAP
             Dim IsLine As Boolean = MyGroup.ChartType = Chart2DTypeEnum.XYPlot OrElse MyGroup.ChartType = Chart2DTypeEnum.Step
             MyGroup.ChartData.Highlight.Activation = If(IsLine AndAlso MyGroup.Stacked, HighlightActivationEnum.MouseMove, HighlightActivationEnum.Invoke)
             MyGroup.ChartData.Highlight.PlotElement = If(IsLine, PlotElementEnum.Series, PlotElementEnum.Points)
+            ' A charted group's value axis follows its stacking: up to the tallest stack, or to the greatest value.
+            If MyGroup Is Me.ChartGroups.Group0 AndAlso MyGroup.ChartData.SeriesList.Count > 0 Then
+                Me.PrepareAxisYMaxValue()
+                Me.SetAxisYForGraph()
+            End If
         End Sub
 
     End Class
