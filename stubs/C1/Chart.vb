@@ -1325,7 +1325,7 @@ Namespace C1.Win.C1Chart
             Dim groups = ChartGroups.ChartGroupsCollection.Where(Function(gr) gr.Visible AndAlso gr.ChartData.SeriesList.Count > 0).ToList()
             mLegendRect = Rectangle.Empty
             If Legend.Visible AndAlso groups.Count > 0 Then
-                Dim w = 120
+                Dim w = Math.Min(120, area.Width \ 3)
                 mLegendRect = New Rectangle(area.Right - w, area.Top, w, area.Height)
                 Dim y = area.Top
                 For Each gr In groups
