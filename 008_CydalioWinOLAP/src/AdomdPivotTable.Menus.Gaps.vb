@@ -391,7 +391,7 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The given objects take their hierarchy's place on an axis of the table's query (a function
-    ''' given is applied to them), the axis is prepared again and the table runs; no object, no change.
+    ''' given is applied to them), the axis is prepared again and the table runs, a step of its history; no object, no change.
     ''' </summary>
     Private Sub SetAxisObjects(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyObjects As Cydalio.OlapParser.ParserObjects, Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
         If MyObjects Is Nothing OrElse MyObjects.Count = 0 Then Exit Sub
@@ -399,8 +399,7 @@ Partial Public Class AdomdPivotTable
         MyParser.ReplaceHierarchy(MyHierarchy, MyObjects)
         If MyFunction IsNot Nothing Then MyParser.ParserHierarchies(MyHierarchy.UniqueName).ParserFunctions.Add(MyFunction)
         MyParser.PrepareMdx(MyAxis, False)
-        Dim MyMdxCommand As String = CStr(mvarParserBuilder)
-        If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
+        Me.ExecuteQuery(mvarParserBuilder)
     End Sub
 
 #End Region

@@ -8,7 +8,7 @@ Imports Xunit
 ''' Exploring a pivot from the window's ribbon and the grid's menus once it shows data (the pivot of two measures by
 ''' product category designed from New Report Olap): Pivot Swap Axis puts the measures on the rows, and the history's
 ''' Previous and Next go back to the first layout and forth to the swapped one, their buttons enabled as the history
-''' allows; a member's row menu drills it down, a column member's menu collapses it back; the ribbon's Rows group holds a
+''' allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
 ''' the member search dialog.
 ''' </summary>
@@ -77,6 +77,9 @@ Public Class PivotExploreTests
             GridMenu(0, 2, "Collapse").PerformClick()
             Wait()
             Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
+            ' Both are steps of the history: Previous shows the drilled members again.
+            Click("RBHistoryPrevious")
+            Assert.Contains("Sales Amount|92,100.00|1,645.00|176.00|1,250.00", Cells())
         Finally
             Unregister()
         End Try
