@@ -18,8 +18,8 @@ Partial Public Class PowerPanels
         For Each MyAxis As PivotAxis In MyPivotTable.PivotData.PivotAxes
             Dim MyGroup As C1.Win.C1Ribbon.RibbonGroup = If(MyAxis.PivotAxisIndex = PivotAxisIndex.Rows, Me.RGPivotDataRowAxis, If(MyAxis.PivotAxisIndex = PivotAxisIndex.Columns, Me.RGPivotDataColumnAxis, Nothing))
             If MyGroup Is Nothing Then Continue For
-            ' As the first commit's: a lone column hierarchy is passed on no axis (no layout menus).
-            Dim MyAxisIndex As PivotAxisIndex = If(MyGroup Is Me.RGPivotDataColumnAxis AndAlso MyAxis.PivotHierarchies.Count <= 1, PivotAxisIndex.None, MyAxis.PivotAxisIndex)
+            ' A lone column hierarchy is passed on the data axis: its calculated members and sets are listed, with no layout menus.
+            Dim MyAxisIndex As PivotAxisIndex = If(MyGroup Is Me.RGPivotDataColumnAxis AndAlso MyAxis.PivotHierarchies.Count <= 1, PivotAxisIndex.Data, MyAxis.PivotAxisIndex)
             For Each MyPivotHierarchy As PivotHierarchy In MyAxis.PivotHierarchies
                 MyGroup.Items.Add(Me.GetRowColDimensionSplitButton(MyPivotHierarchy, MyAxisIndex, MyAxis.PivotHierarchies.Count, MyPivotTable.ParserBuilder))
             Next

@@ -58,6 +58,10 @@ Public Class CalculatedMemberTests
             Wait()
             Assert.Contains("Double Sales", Cells()(0))
             Assert.Contains("Bikes|92,100.00|68|184,200.00", Cells())
+            ' Measures, the lone column hierarchy, lists the measure in its Remove menu
+            HierarchyItem("RGPivotDataColumnAxis", "Measures", "Calculated Measures", "Remove", "Double Sales").PerformClick()
+            Wait()
+            Assert.DoesNotContain("Double Sales", Cells()(0))
         Finally
             Unregister()
         End Try
