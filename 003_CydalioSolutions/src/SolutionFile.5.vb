@@ -22,6 +22,9 @@ Partial Public Class SolutionFile
         ' By then mvarDocument has already been replaced, and the file may not have been
         ' written. For example, a Nothing MyReportSheetTypes or a data source whose File is
         ' Nothing stops the rebuild before anything is saved.
+        ' The file object keeps the comments and cascading flag it writes, as its reading does.
+        mvarComments = MyComments
+        mvarAllowCascading = MyAllowCascading
         Try
             mvarDocument = New XmlDocument
 

@@ -28,7 +28,8 @@ End Module
 
 ''' <summary>
 ''' The Show Comments button opens the comments explorer on the current report: what is typed there and saved with its
-''' File menu's Save goes with the report into its report file and shows again when the report opens anew; New clears it.
+''' File menu's Save goes with the report into its report file and shows again when the report opens anew from the saved
+''' file; New clears it.
 ''' </summary>
 Public Class CommentExplorerTests
     Inherits CategoryPivotTests
@@ -51,7 +52,7 @@ Public Class CommentExplorerTests
         Dim MyFile As SolutionFile = MyReports.GetQueryFile(Path.Combine(MyReports.DisplayLocation, "Comments.Cydalio"))
         mvarWindow.CurrentDocument.Save(MyFile)
 
-        CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MySource.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Single())
+        CType(mvarWindow, IExecuteDocuments).Execute(MyFile)
         Wait()
         WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBShowComments").PerformClick()
 
