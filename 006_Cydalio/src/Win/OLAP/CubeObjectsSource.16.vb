@@ -15,7 +15,7 @@ Namespace Win.OLAP
         ''' <summary>
         ''' Fills the shared popup menu for the tree object in MyData: Dimension, Hierarchy, Level,
         ''' Member, KPI, Measure, CalculatedMembers or CalculatedSets. Add-to items are offered only
-        ''' while the object's hierarchy is not yet on any axis; a KPI is the exception. In every
+        ''' while the object's hierarchy is not yet on any axis; a KPI is the exception, and a measure goes to the rows or columns that show the measures. In every
         ''' other case the menu is left empty.
         ''' </summary>
         Public Overridable Sub PrepareContextMenu(ByVal MyParserBuilder As Cydalio.OlapParser.ParserBuilder, ByRef MyData As Object)
@@ -318,13 +318,13 @@ Namespace Win.OLAP
                     End If
 
                 Case MyData.GetType() Is GetType(Cydalio.Connectors.Olap.Measure)
-                    ' A measure is placed through its Hierarchy. Once that hierarchy is on an
-                    ' axis, no other measure gets a menu either.
+                    ' A measure is placed through its Hierarchy. Once that hierarchy is on the
+                    ' rows or columns, a further measure goes only to that axis.
                     MyPos = MyParserBuilder.IsItemPresent(CType(MyData, Cydalio.Connectors.Olap.Measure).Hierarchy)
-                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined Then
-                        MakeEnabled(MenuAddToRows, True)
-                        MakeEnabled(MenuAddToColumns, True)
-                        MakeEnabled(MenuAddToFilter, True)
+                    If MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined OrElse MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn OrElse MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow Then
+                        MakeEnabled(MenuAddToRows, MyPos <> Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn)
+                        MakeEnabled(MenuAddToColumns, MyPos <> Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow)
+                        MakeEnabled(MenuAddToFilter, MyPos = Cydalio.Olap.Data.PivotAxisIndex.AxisIndexUndefined)
                         MenuAddToRows.DropDownItems.Clear()
                         MenuAddToColumns.DropDownItems.Clear()
                         MenuAddToFilter.DropDownItems.Clear()
