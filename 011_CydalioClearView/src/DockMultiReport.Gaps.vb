@@ -237,7 +237,7 @@ Partial Public Class DockMultiReport
     Public Overrides Sub RefreshAll()
         OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.LoadingRequested, Nothing)
         For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
-            mySheet.Refresh()
+            mySheet.RefreshAll()
         Next
         OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.LoadingDone, Nothing)
     End Sub

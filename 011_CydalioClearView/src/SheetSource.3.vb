@@ -107,6 +107,7 @@ Partial Public Class SheetSource
                             Exit Sub
                         End If
                     End If
+                    CType(mySmartPanel.Controls(0), Cydalio.Solutions.IQuery).ExecuteQuery()
                 End If
             End If
         End If

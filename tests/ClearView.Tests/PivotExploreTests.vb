@@ -10,7 +10,7 @@ Imports Xunit
 ''' Previous and Next go back to the first layout and forth to the swapped one, their buttons enabled as the history
 ''' allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
-''' the member search dialog.
+''' the member search dialog; Refresh runs the pivot's query again.
 ''' </summary>
 Public Class PivotExploreTests
     Inherits CubeWindowTests
@@ -80,6 +80,19 @@ Public Class PivotExploreTests
             ' Both are steps of the history: Previous shows the drilled members again.
             Click("RBHistoryPrevious")
             Assert.Contains("Sales Amount|92,100.00|1,645.00|176.00|1,250.00", Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RefreshRunsThePivotAgain()
+        Try
+            DesignSamplePivot()
+            mvarWindow.PivotTable(1, 1) = "spoilt"
+            CType(Member(mvarWindow, "RSBRefresh"), RibbonSplitButton).PerformClick()
+            Wait()
+            Assert.Contains("Bikes|92,100.00|68", Cells())
         Finally
             Unregister()
         End Try
