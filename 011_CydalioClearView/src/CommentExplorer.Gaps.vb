@@ -60,23 +60,23 @@ Partial Public Class CommentExplorer
         Me.ListCellNotes.Items.Clear()
         Dim MyTable As Cydalio.Win.OLAP.AdomdPivotTable = TryCast(Me.Caller.PivotTable, Cydalio.Win.OLAP.AdomdPivotTable)
         If MyTable Is Nothing OrElse MyTable.PivotData Is Nothing Then Exit Sub
-        For Each MyNote As Cydalio.Olap.Data.PivotCellNote In MyTable.PivotData.PivotCellNotes
-            Using MyText As New RichTextBox()
+        Using MyText As New RichTextBox()
+            For Each MyNote As Cydalio.Olap.Data.PivotCellNote In MyTable.PivotData.PivotCellNotes
                 If MyNote.Comments.StartsWith("{\rtf") Then MyText.Rtf = MyNote.Comments Else MyText.Text = MyNote.Comments
                 Me.ListCellNotes.Items.Add(New ListViewItem({MyTable.GetCellMembersCaption(MyNote.Row, MyNote.Col), MyText.Text.Trim()}) With {.Tag = MyNote})
-            End Using
-        Next
+            Next
+        End Using
     End Sub
 
     Private Sub OnCellNoteMenu(ByVal MySender As Object, ByVal e As EventArgs) Handles MenuEditCellNote.Click, MenuRemoveCellNote.Click
         Dim MyTable As Cydalio.Win.OLAP.PivotTable = Me.Caller.PivotTable
         If MyTable Is Nothing OrElse Me.ListCellNotes.SelectedItems.Count = 0 Then Exit Sub
-        Dim MyNote As Object = Me.ListCellNotes.SelectedItems(0).Tag
+        Dim MyNote As Cydalio.Olap.Data.PivotCellNote = CType(Me.ListCellNotes.SelectedItems(0).Tag, Cydalio.Olap.Data.PivotCellNote)
         If MySender Is Me.MenuEditCellNote Then
-            Me.Caller.OnPivotTableEvents(MyTable, Cydalio.Win.OLAP.PivotTableEvents.EditComments, MyNote)
+            Me.Caller.OnPivotTableEvents(MyTable, Cydalio.Win.OLAP.PivotTableEvents.EditComments, CObj(MyNote))
         Else
-            MyTable.PivotData.PivotCellNotes.Remove(CType(MyNote, Cydalio.Olap.Data.PivotCellNote))
-            MyTable.SetCellStyle(CType(MyNote, Cydalio.Olap.Data.PivotCellNote).Row, CType(MyNote, Cydalio.Olap.Data.PivotCellNote).Col, MyTable.Styles("DataStyle"))
+            MyTable.PivotData.PivotCellNotes.Remove(MyNote)
+            MyTable.SetCellStyle(MyNote.Row, MyNote.Col, MyTable.Styles("DataStyle"))
         End If
         Me.ShowCellNotes()
     End Sub
