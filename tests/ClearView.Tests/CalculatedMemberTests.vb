@@ -15,11 +15,6 @@ Imports Xunit
 Public Class CalculatedMemberTests
     Inherits CubeWindowTests
 
-    Private Function Cells() As String()
-        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
-        Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
-    End Function
-
     ''' <summary>The item of that text in the hierarchy button's menu after the label of that text (in its submenu when given).</summary>
     Private Function HierarchyItem(ByVal MyGroup As String, ByVal MyHierarchy As String, ByVal MyLabel As String, ByVal MyText As String, Optional ByVal MySubItem As String = Nothing) As RibbonItem
         Dim MyButton As RibbonSplitButton = CType(Member(mvarWindow, MyGroup), RibbonGroup).Items.OfType(Of RibbonSplitButton)().Single(Function(b) b.Text = MyHierarchy)

@@ -72,6 +72,12 @@ Public MustInherit Class CubeWindowTests
         If mvarDialogError IsNot Nothing Then Throw New Exception(mvarDialogError.Message, mvarDialogError)
     End Sub
 
+    ''' <summary>The current pivot table's rows, each its cells' texts joined by |.</summary>
+    Protected Function Cells() As String()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
+    End Function
+
     ''' <summary>A control, menu item or value an object holds under this name, whatever its access.</summary>
     Protected Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
         Const MyFlags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic

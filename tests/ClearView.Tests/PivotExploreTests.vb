@@ -15,11 +15,6 @@ Imports Xunit
 Public Class PivotExploreTests
     Inherits CubeWindowTests
 
-    Private Function Cells() As String()
-        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
-        Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
-    End Function
-
     Private Sub Click(ByVal MyName As String)
         Dim MyButton As RibbonButton = CType(Member(mvarWindow, MyName), RibbonButton)
         Assert.True(MyButton.Enabled, MyName)

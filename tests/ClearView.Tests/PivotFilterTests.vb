@@ -21,7 +21,7 @@ Public Class PivotFilterTests
     ''' <summary>The designed pivot's rows: the cube file's sums of Sales Amount and Quantity by product category.</summary>
     Private Shared ReadOnly mvarDesigned As String() = {"Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}
 
-    Private Function Cells(Optional ByVal MyTable As Cydalio.Win.OLAP.PivotTable = Nothing) As String()
+    Private Shadows Function Cells(Optional ByVal MyTable As Cydalio.Win.OLAP.PivotTable = Nothing) As String()
         If MyTable Is Nothing Then MyTable = mvarWindow.PivotTable
         Return Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
     End Function
