@@ -287,6 +287,8 @@ Partial Public Class PowerPanels
         Me.CreateGridLineMenus()
         Me.CreateDataLabelElements()
         Me.CreateAxisMenus()
+        ' The captions of the menus built above are set by the language's resources.
+        Me.ResetLanguage()
 
         mvarCmdArgs = MyCmdArgs
 

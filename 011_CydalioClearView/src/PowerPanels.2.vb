@@ -149,7 +149,7 @@ Partial Public Class PowerPanels
         ' Remove starts disabled, and nothing in this method enables it.
         Me.RBFormatRemove.Enabled = False
         Me.RBFormatRemove.Name = "RBFormatRemove"
-        Me.RBFormatRemove.Text = ""
+        Me.RBFormatRemove.Text = "Remove"
 
         AddHandler Me.RBFormat1.Click, AddressOf Me.OnSelectedFormat
         AddHandler Me.RBFormat2.Click, AddressOf Me.OnSelectedFormat

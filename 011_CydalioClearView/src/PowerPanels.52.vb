@@ -318,14 +318,4 @@ Partial Public Class PowerPanels
     Private WithEvents MenuPivotGraph3D As ToolStripMenuItem
     Private WithEvents MenuEdit As ToolStripMenuItem
 
-    ''' <summary>
-    ''' Sets what follows the chosen language: the resources and the connection dialogs take the
-    ''' culture. The captions of the main window's pieces are in PowerPanels.51, which stays out
-    ''' of the build (it names controls of another designer).
-    ''' </summary>
-    Public Sub ResetLanguage() Implements Cydalio.Common.ILocalization.ResetLanguage
-        If mvarCulture Is Nothing Then mvarCulture = Globalization.CultureInfo.CurrentUICulture
-        System.Threading.Thread.CurrentThread.CurrentUICulture = mvarCulture
-        Cydalio.Win.Connection.ConnectonCulture.ResetLanguage(mvarCulture)
-    End Sub
 End Class

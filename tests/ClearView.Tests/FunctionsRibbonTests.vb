@@ -106,4 +106,14 @@ Public Class FunctionsRibbonTests
         Assert.Equal(SparklineType.Line, MyTable.SparklineGraph(SparklinePosition.Left, Nothing).Type)
     End Sub
 
+    <Fact>
+    Public Sub TheInsertFunctionAndConditionalMenusShowTheirItemsCaptions()
+        Dim MyRight As C1.Win.C1Ribbon.RibbonSplitButton = WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonSplitButton)(mvarWindow, "RSBInsertFunctionsRight")
+        Assert.Equal({"Static Functions", "Sums", "Average", "", "% in Series", "% in Set", "", "Maximum", "Minimum", "", "Count", "Std Dev", "", "Difference", "Rank", "Graphs", "Sparklines", "Dynamic Functions", "Sums", "Average"},
+                     MyRight.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Select(Function(i) i.Text).ToArray())
+        For Each MyCaption As String() In {({"RBExceptionTop10Items", "10 Items"}), ({"RLExceptionTop", "Top"}), ({"RBExceptionBottom25Items", "25 Items"}), ({"RBDataBarsSeries", "Series"}), ({"RBIconSetsSeries", "Series"}), ({"RBIconSetsView", "View"}), ({"RBFormatRemove", "Remove"})}
+            Assert.Equal(MyCaption(1), WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonItem)(mvarWindow, MyCaption(0)).Text)
+        Next
+    End Sub
+
 End Class
