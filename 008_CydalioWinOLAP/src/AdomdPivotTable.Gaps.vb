@@ -222,6 +222,8 @@ Partial Public Class AdomdPivotTable
             mvarStartRow = MyHeaderRows
             mvarStartColumn = MyHeaderColumns
             Me.PrepareTableStyles()
+            ' Each measure counts and sums this result's cells alone (PrepareMeasureDataType below), as the first commit's loaders did.
+            If Me.PivotMeasures IsNot Nothing Then Me.PivotMeasures.ForEach(Sub(MyPivotMeasure) MyPivotMeasure.ResetCellCount())
             For MyColumn As Integer = 0 To MyColumnCount - 1
                 Dim MyMembers As Microsoft.AnalysisServices.AdomdClient.MemberCollection = MyColumnAxis.Positions(MyColumn).Members
                 For MyLevel As Integer = 0 To MyMembers.Count - 1
@@ -245,6 +247,8 @@ Partial Public Class AdomdPivotTable
                     Me(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn) = If(String.IsNullOrEmpty(MyCell.FormattedValue), MyCell.Value, MyCell.FormattedValue)
                     Me.SetUserData(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, MyCell)
                     Me.SetCellStyle(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn, Me.Styles("DataStyle"))
+                    Dim MyPivotMeasure As Cydalio.Olap.Data.PivotMeasure = Me.GetPivotMeasure(MyHeaderRows + MyRow, MyHeaderColumns + MyColumn)
+                    If MyCell.Value IsNot Nothing AndAlso MyPivotMeasure IsNot Nothing Then CellPropertyRoutines.PrepareMeasureDataType(MyCell, MyPivotMeasure)
                 Next
             Next
             Me.DisplayExceptions()

@@ -8,7 +8,7 @@ Imports Xunit
 ''' <summary>
 ''' The Conditional Analysis tab acts on the measure of the selected cell: a Format button shows its cells in that format
 ''' and Remove as the cube formats them, Series gives it data bars in the fill colour picked, and the Conditional Explorer
-''' button lists the cells of its exception (Top 25 Percent of three categories: the first).
+''' button lists the cells of its exception (Top 25 Percent of three categories: the first, with its share of the measure's sum).
 ''' </summary>
 Public Class ConditionalMenusTests
     Inherits SampleWindowTests
@@ -49,6 +49,8 @@ Public Class ConditionalMenusTests
         Assert.True(mvarWindow.ConditionalExplorer.Visible)
         Assert.Equal(3, mvarWindow.ConditionalExplorer.ExceptionSource.Rows.Count)
         Assert.Equal("Bikes - Sales Amount", CStr(mvarWindow.ConditionalExplorer.ExceptionSource(2, 1)))
+        Dim MyAmounts As Double() = Enumerable.Range(MyRow, MyTable.Rows.Count - MyRow).Select(Function(r) CDbl(MyTable.GetCellValue(r, MyAmount))).ToArray()
+        Assert.Equal(FormatNumber(100 * MyAmounts.Max() / MyAmounts.Sum(), 2) & "%", CStr(mvarWindow.ConditionalExplorer.ExceptionSource(2, 4)))
     End Sub
 
 End Class
