@@ -15,28 +15,9 @@ End Class
 
 Partial Public Class SegmentationTableSource
 
-    ''' <summary>
-    ''' The segment letter of a cell under a segmentation type: its found or expected segment (A to J), or for the default
-    ''' segmentation its default class read as A, B and C (the simulation page's "Default (A=30,B=50,C=20)").
-    ''' </summary>
+    ''' <summary>The segment letter of a cell under a segmentation type, as the segmentation panel draws it.</summary>
     Friend Shared Function SegmentOf(ByVal MyCell As Cydalio.Olap.Data.ISegmentationCell, ByVal MyType As Cydalio.Common.Analysis.SegmentationEnum) As String
-        Select Case MyType
-            Case Cydalio.Common.Analysis.SegmentationEnum.Expected
-                Return MyCell.ExpectedType.ToString()
-            Case Cydalio.Common.Analysis.SegmentationEnum.Found
-                ' The found segments are numbered (Segment1 to Segment10): read as A to J.
-                Dim MyNumber As Integer
-                If Integer.TryParse(MyCell.FoundType.ToString().Replace("Segment", ""), MyNumber) Then Return ChrW(AscW("A"c) + MyNumber - 1)
-                Return MyCell.FoundType.ToString()
-        End Select
-        Select Case MyCell.DefaultType
-            Case Cydalio.Common.Analysis.SegementationCellEnum.Failure
-                Return "A"
-            Case Cydalio.Common.Analysis.SegementationCellEnum.Warning
-                Return "B"
-            Case Else
-                Return "C"
-        End Select
+        Return Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(MyCell, MyType)
     End Function
 
     ''' <summary>

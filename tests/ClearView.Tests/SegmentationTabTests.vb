@@ -9,7 +9,7 @@ Imports Xunit
 ''' <summary>
 ''' The Segmentation Analysis tab of a segmentation the window runs (Sales Amount by product category): its measure's
 ''' button runs the segmentation into the segmentation explorer (the default table and the simulation page, whose split
-''' the members segmentation follows), and the
+''' the members segmentation follows) and draws it on its own panel, and the
 ''' connect-to menus put its segments into separate sheets or into one dashboard.
 ''' </summary>
 Public Class SegmentationTabTests
@@ -48,6 +48,13 @@ Public Class SegmentationTabTests
         Dim MyTable As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableDefault
         Assert.Equal({"A Bikes 92100", "B Accessories 1821", "C Clothing 1250"}, Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) MyTable(r, 1) & " " & MyTable(r, 2) & " " & MyTable(r, 3)).ToArray())
         Assert.Equal(3, mvarWindow.SegmentationExplorer.SimulationSource.Segmentation.SegmentationCells.Count)
+        ' The segmentation's own panel draws its segments, each beside its member: three rows of a segment and a category.
+        Dim MyContainer As SAContainer = FindAll(Of SAContainer)(mvarWindow.SegmentationControl).Single()
+        Using MyImage As New Drawing.Bitmap(MyContainer.Width, MyContainer.Height)
+            MyContainer.DrawToBitmap(MyImage, New Drawing.Rectangle(0, 0, MyImage.Width, MyImage.Height))
+            Dim MyBoxes As Func(Of Integer, Drawing.Color, Integer) = Function(x, MyColor) Enumerable.Range(1, MyImage.Height - 1).Count(Function(y) MyImage.GetPixel(x, y).ToArgb() = MyColor.ToArgb() AndAlso MyImage.GetPixel(x, y - 1).ToArgb() <> MyColor.ToArgb())
+            Assert.Equal({3, 3}, {MyBoxes(10, Drawing.Color.Gold), MyBoxes(178, Drawing.Color.LightSteelBlue)})
+        End Using
         RibbonItem("RTBSegmentation3TypeMembers").PerformClick()
         Dim MyMembers As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableExpected
         Assert.Equal({"A", "B", "C"}, Enumerable.Range(1, MyMembers.Rows.Count - 1).Select(Function(r) CStr(MyMembers(r, 1))).ToArray())

@@ -146,16 +146,18 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
             Me.OnPropertyChanged(Me, SegmentationEvents.Segmentation_Completed, MySegmentation)
         End Sub
 
-        ''' <summary>Sorts the segmentation's cells again and sets their segments anew.</summary>
+        ''' <summary>Sorts the segmentation's cells again and sets their segments anew; the panel draws them again.</summary>
         Public Overrides Sub ResetSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation)
             If MySegmentation Is Nothing Then Exit Sub
             MySegmentation.PrepareSegments()
+            Me.SAContainerControl.Invalidate()
         End Sub
 
         Public Overrides Sub RemoveSegmentation(ByRef MySegmentation As Cydalio.Olap.Data.Segmentation)
             If MySegmentation Is Nothing Then Exit Sub
             Me.OnPropertyChanged(Me, SegmentationEvents.Segmentation_Removing, MySegmentation)
             MySegmentation.SegmentationCells.Clear()
+            Me.SAContainerControl.Invalidate()
             Me.OnPropertyChanged(Me, SegmentationEvents.Segmentation_Removed, MySegmentation)
         End Sub
 
