@@ -15,16 +15,14 @@ Partial Public Class PowerWindow
 #End Region
 
     ''' <summary>
-    ''' Returns Nothing when there is no current sheet or the sheet hosts no control.
+    ''' Returns Nothing when there is no current sheet or the sheet holds no pivot table.
     ''' </summary>
     Public ReadOnly Property PivotTable As Cydalio.Win.OLAP.PivotTable Implements Cydalio.Win.OLAP.IPivotTableEvents.PivotTable
         Get
             Dim Sheet As Cydalio.Win.OLAP.Source.CVReportSheet = Me.CurrentSheet
             If Sheet Is Nothing Then Return Nothing
-            If Sheet.Control Is Nothing Then Return Nothing
-            ' The sheet's control must be a PivotTable; any other control type makes CType throw
-            ' InvalidCastException.
-            Return CType(Sheet.Control, Cydalio.Win.OLAP.PivotTable)
+            ' The sheet's table of that kind (005 CVReportSheet.PivotTable).
+            Return Sheet.PivotTable
         End Get
     End Property
 End Class

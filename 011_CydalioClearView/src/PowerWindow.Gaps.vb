@@ -55,7 +55,7 @@ Partial Public Class PowerWindow
                 Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = TryCast(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
                 If MyError IsNot Nothing AndAlso Not String.IsNullOrEmpty(MyError.Description) Then MessageBox.Show(MyError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 SetPanelProgress("", False)
-            Case "ExecutionCompleted", "ExecutionCancelled"
+            Case "ExecutionCompleted", "ExecutionCancelled", "DisplayedCellset", "Displayed"
                 SetPanelProgress("", False)
                 Me.InitialiseRibbon()
                 Me.SetStatusBarMenus()

@@ -108,6 +108,10 @@ Public Class SolutionsExplorerTests
         AppMenuItem("RBOpenSolution").PerformClick()
     End Sub
 
+    Private Shared Function Rows(ByVal MyTable As Cydalio.Win.OLAP.PivotTable) As String()
+        Return Enumerable.Range(0, MyTable.Rows.Count).Select(Function(r) String.Join("|", Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c))))).ToArray()
+    End Function
+
     Private Function Tabs() As C1.Win.C1Command.C1DockingTab
         Return FindAll(Of C1.Win.C1Command.C1DockingTab)(mvarWindow).Single(Function(t) t.Name = "DockingTabFill")
     End Function
@@ -209,10 +213,16 @@ Public Class SolutionsExplorerTests
             ClickMenu(Node(MyName, "Reports", "Sub", "Saved"), "Copy")
             ClickMenu(Node(MyName, "Reports"), "Paste")
             ClickMenu(Node(MyName, "Reports", "Saved"), "Execute (New Window )")
-            Assert.Single(Application.OpenForms.OfType(Of PowerWindow)().Where(Function(w) w.Visible AndAlso w.Text = "Saved"))
+            Dim MyNewWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single(Function(w) w.Visible AndAlso w.Text = "Saved")
+            Wait()
+            ' The new window runs the report's pivot as the main window does, and its status ends cleared.
+            Dim MyNewRows As String() = Rows(MyNewWindow.PivotTable)
+            Assert.Equal(String.Empty, CType(GetType(PowerWindow).GetProperty("SBPanelStatus", All).GetValue(MyNewWindow), C1.Win.C1Ribbon.RibbonLabel).Text)
 
             ClickMenu(Node(MyName, "Reports", "Saved"), "Execute")
             Wait()
+            Assert.Equal(Rows(mvarWindow.PivotTable), MyNewRows)
+            Assert.True(MyNewRows.Length > 1)
             Dim MyPath As String = Path.Combine(mvarFolder, "Reports", "Saved.Cydalio")
             Assert.Equal(MyPath, mvarWindow.CurrentDocument.SolutionFile.FullName.Replace("\", "/"))
 
