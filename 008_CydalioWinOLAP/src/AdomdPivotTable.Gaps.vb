@@ -676,8 +676,8 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' Runs a distribution analysis over the grid's values: each data cell of the analysis's
-    ''' measure joins the first range whose Low to High holds its value and takes that range's
-    ''' back colour, through a cell style made for the range.
+    ''' measure joins the first range whose Low to High holds its value, under its members' caption (the distribution
+    ''' explorer's Range data lists it), and takes that range's back colour, through a cell style made for the range.
     ''' </summary>
     Private Sub RunDistributionAnalysis(ByVal MyObject As Object)
         Dim MyAnalysis As Cydalio.Olap.Data.DistributionAnalysis = TryCast(MyObject, Cydalio.Olap.Data.DistributionAnalysis)
@@ -701,7 +701,7 @@ Partial Public Class AdomdPivotTable
                 Dim MyValue As Double = CDbl(MyCell.Value)
                 For Each MyRange As Cydalio.Olap.Data.IDistributionRange In MyAnalysis.Ranges
                     If MyValue >= CDbl(MyRange.Low) AndAlso MyValue <= CDbl(MyRange.High) Then
-                        MyRange.AddRangeCell(MyRow, MyColumn, MyValue)
+                        MyRange.AddRangeCell(MyRow, MyColumn, MyValue).Caption = Me.GetCellMembersCaption(MyRow, MyColumn)
                         MyRange.IsFound = True
                         Me.SetCellStyle(MyRow, MyColumn, CType(MyRange.Style, C1.Win.C1FlexGrid.CellStyle))
                         Exit For

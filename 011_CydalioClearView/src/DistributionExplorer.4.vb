@@ -27,21 +27,15 @@ Partial Public Class DistributionExplorer
       If Me.GridRangeAnalysis.Styles("SSubtotal1") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("SSubtotal1")
       If Me.GridRangeAnalysis.Styles("NumStyle") IsNot Nothing Then Me.GridRangeAnalysis.Styles.Remove("NumStyle")
 
-      Me.InitializeStyles()
-
-      Me.PrepareGridStyles(Me)
-      Me.SetStyles(Me.GridRangeAnalysis)
-
       Dim __DistributionAnalysis As IDistributionAnalysis
 
       __DistributionAnalysis = Me.DistributionAnalysis
-      ' Nothing is filled when there is no analysis, no range, or only zero values. The styles
+      ' Nothing is filled when there is no analysis or no range. The styles
       ' have already been reset at this point.
       If __DistributionAnalysis Is Nothing Then Return
 
       If __DistributionAnalysis.Ranges Is Nothing Then Return
       If __DistributionAnalysis.Ranges.Count <= 0 Then Return
-      If __DistributionAnalysis.AllZero Then Return
 
       Dim __HeaderStyle As CellStyle = Nothing
       Dim __DataStyle As CellStyle = Nothing
@@ -52,7 +46,6 @@ Partial Public Class DistributionExplorer
 
       Dim __FlexGrid As C1.Win.C1FlexGrid.C1FlexGrid
       __FlexGrid = Me.GridRangeAnalysis
-      Me.PrepareGrid(__FlexGrid)
 
       Dim __PivotTable As PivotTable
       __PivotTable = Me.PivotTable
@@ -64,49 +57,6 @@ Partial Public Class DistributionExplorer
         __DataStyle = Me.GridRangeAnalysis.Styles("DataStyle")
         __SubtotalStyle = Me.GridRangeAnalysis.Styles("SSubtotal0")
         __NumStyle = Me.GridRangeAnalysis.Styles("NumStyle")
-      Else
-        __HeaderStyle = Me.GridRangeAnalysis.Styles.Add("FixedColumnHeaderStyle")
-        __HeaderStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
-        __HeaderStyle.BackColor = Color.FromArgb(234, 239, 247)
-        __HeaderStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
-        __HeaderStyle.TextAlign = TextAlignEnum.CenterCenter
-        __HeaderStyle.WordWrap = True
-        __HeaderStyle.Border.Color = Color.FromArgb(152, 186, 230)
-        __HeaderStyle.Border.Direction = BorderDirEnum.Both
-        __HeaderStyle.Border.Style = BorderStyleEnum.Flat
-        __HeaderStyle.Border.Width = 1
-
-        __DataStyle = Me.GridRangeAnalysis.Styles.Add("DataStyle")
-        __DataStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
-        __DataStyle.BackColor = Common.Utility.GetWorksheetColor()
-        __DataStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
-        __DataStyle.TextAlign = TextAlignEnum.RightCenter
-        __DataStyle.Border.Color = Common.Utility.GetSummaryColor()
-        __DataStyle.Border.Direction = BorderDirEnum.Both
-        __DataStyle.Border.Style = BorderStyleEnum.Flat
-        __DataStyle.Border.Width = 1
-
-        __SubtotalStyle = Me.GridRangeAnalysis.Styles.Add("SSubtotal0")
-        __SubtotalStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
-        __SubtotalStyle.BackColor = Color.FromArgb(201, 223, 243)
-        __SubtotalStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
-        __SubtotalStyle.TextAlign = TextAlignEnum.LeftCenter
-        __SubtotalStyle.WordWrap = True
-        __SubtotalStyle.Border.Color = Common.Utility.GetSubtotalColor()
-        __SubtotalStyle.Border.Direction = BorderDirEnum.Both
-        __SubtotalStyle.Border.Style = BorderStyleEnum.Flat
-        __SubtotalStyle.Border.Width = 1
-
-        __NumStyle = Me.GridRangeAnalysis.Styles.Add("NumStyle")
-        __NumStyle.Font = New Font(RangeAnalysisFlexGrid.Font, FontStyle.Regular)
-        __NumStyle.BackColor = Color.FromArgb(201, 223, 243)
-        __NumStyle.ForeColor = Common.Utility.GetUserDefinedForeColor()
-        __NumStyle.TextAlign = TextAlignEnum.RightCenter
-        __NumStyle.WordWrap = True
-        __NumStyle.Border.Color = Common.Utility.GetSubtotalColor()
-        __NumStyle.Border.Direction = BorderDirEnum.Both
-        __NumStyle.Border.Style = BorderStyleEnum.Flat
-        __NumStyle.Border.Width = 1
       End If
 
       ' One fixed header row and one fixed column. Column 0 stays empty and holds the tree and
@@ -118,12 +68,9 @@ Partial Public Class DistributionExplorer
       ' Column 3 holds the raw cell values, which show in the "n" format.
       Me.GridRangeAnalysis.Cols(3).Format = "n"
 
-      Me.AdjustRowHeights(Me.GridRangeAnalysis)
-
       __FlexGrid = Nothing
 
       __FlexGrid = Me.GridRangeAnalysis
-      Me.PrepareGrid(__FlexGrid)
 
       __FlexGrid.SetData(0, 1, "Range")
       __FlexGrid.SetData(0, 2, "Cell Name")
@@ -142,20 +89,20 @@ Partial Public Class DistributionExplorer
         If __Range IsNot Nothing AndAlso __Range.Cells.Count > 0 Then
           For Each __DistributionCell In __Range.Cells
             __FlexGrid.Rows.Count += 1
-            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 1, __Range.Name)
-            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 2, __DistributionCell.Name)
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 1, __Range.Caption)
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 2, __DistributionCell.Caption)
             __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 3, __DistributionCell.Value)
             ' % Range is the cell's share of its own range, so 25 in a range of 200 gives
             ' "12.50%". FormatNumber keeps two decimals, a leading zero, a minus sign instead of
             ' parentheses, and digit grouping.
-            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 4, FormatNumber(__DistributionCell.Value / __Range.Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+            __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 4, FormatNumber(__DistributionCell.Value / __Range.Sum * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
             __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 3, __DataStyle)
             __FlexGrid.SetCellStyle(__FlexGrid.Rows.Count - 1, 4, __DataStyle)
-            ' Ranges(0) serves as the whole set, because its Value is the % Set denominator. A
-            ' cell of 25 against a first range of 1000 shows "2.50%". A zero cell or a zero
-            ' first range leaves the column empty.
-            If __DistributionAnalysis.Ranges(0).Value <> 0 AndAlso __DistributionCell.Value <> 0 Then
-              __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 5, FormatNumber(__DistributionCell.Value / __DistributionAnalysis.Ranges(0).Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+            ' The measure's sum over the table is the whole set, the % Set denominator. A
+            ' cell of 25 against a sum of 1000 shows "2.50%". A zero cell or a zero
+            ' sum leaves the column empty.
+            If __DistributionAnalysis.PivotMeasure.Sum <> 0 AndAlso __DistributionCell.Value <> 0 Then
+              __FlexGrid.SetData(__FlexGrid.Rows.Count - 1, 5, FormatNumber(__DistributionCell.Value / __DistributionAnalysis.PivotMeasure.Sum * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
             End If
           Next
         End If
@@ -173,12 +120,9 @@ Partial Public Class DistributionExplorer
         __FlexGrid.AutoSizeCol(__Count)
       Next
 
-      Me.AdjustRowHeights(__FlexGrid)
-
       __FlexGrid = Nothing
 
       __FlexGrid = Me.GridRangeAnalysis
-      Me.PrepareGrid(__FlexGrid)
 
       __FlexGrid.Tree.Column = 0
       __FlexGrid.SubtotalPosition = SubtotalPositionEnum.AboveData
@@ -209,14 +153,14 @@ Partial Public Class DistributionExplorer
             If __Range IsNot Nothing AndAlso __Range.Cells.Count > 0 Then
               ' Subtotal builds captions from "Total {0}", so the level-1 row for a range named
               ' "A" reads "Total A". Renaming it to "Total" afterwards stops a second match.
-              If __FlexGrid.Rows(__Count).Caption = "Total " & __Range.Name Then
-                __FlexGrid.SetData(__Count, 1, __Range.Name)
+              If __FlexGrid.Rows(__Count).Caption = "Total " & __Range.Caption Then
+                __FlexGrid.SetData(__Count, 1, __Range.Caption)
                 ' For example, "4 Cells" for a range with four cells.
                 __FlexGrid.SetData(__Count, 2, __Range.Cells.Count.ToString & " Cells")
                 __FlexGrid.SetData(__Count, 4, "100%")
                 __FlexGrid.SetData(__Count, 5, "")
-                If __DistributionAnalysis.Ranges(0).Value <> 0 AndAlso __Range.Value <> 0 Then
-                  __FlexGrid.SetData(__Count, 5, FormatNumber(__Range.Value / __DistributionAnalysis.Ranges(0).Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
+                If __DistributionAnalysis.PivotMeasure.Sum <> 0 AndAlso __Range.Sum <> 0 Then
+                  __FlexGrid.SetData(__Count, 5, FormatNumber(__Range.Sum / __DistributionAnalysis.PivotMeasure.Sum * 100, 2, TriState.True, TriState.False, TriState.True) & "%")
                 End If
                 __FlexGrid.Rows(__Count).Caption = "Total"
               End If
@@ -249,8 +193,6 @@ Partial Public Class DistributionExplorer
       Next
 
       __FlexGrid.Tree.Style = TreeStyleFlags.Lines
-
-      Me.AdjustRowHeights(__FlexGrid)
 
       __FlexGrid = Nothing
     Catch __Exception As Exception

@@ -9,8 +9,8 @@ Imports Cydalio.Win.Controls
 
 Partial Public Class DistributionExplorer
 
-' Left out: helpers that nothing calls. Three reach members of the distribution page written for another grid and
-' chart layout (olapGrid, RangeFlex, RangeGraphCtrl; left out in DistributionExplorer.4/.Design); CopyDataIntoArray
+' Left out: helpers that nothing calls. Three call the distribution page's range data and graph builders
+' (DistributionExplorer.4/.Design, which the explorer itself runs); CopyDataIntoArray
 ' reads a success flag that the chart's CopyDataIn does not return.
 
     <MethodImpl(MethodImplOptions.NoInlining)>

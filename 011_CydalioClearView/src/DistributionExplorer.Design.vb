@@ -26,12 +26,12 @@ Partial Public Class DistributionExplorer
     ''' Row 0 and column 0 are fixed. Only a click in column 2 toggles a range, but any click
     ''' inside the data area rebuilds the distribution view.
     ''' </summary>
-    Private Sub OnGridRangeMouseUp(ByVal MySender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnGridRangeMouseUp(ByVal MySender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GridRange.MouseUp
         Dim cr, cc As Integer
         Dim vsel As Boolean
         Dim bChecked As Boolean
-        cr = Me.RangeFlex.MouseRow
-        cc = Me.RangeFlex.MouseCol
+        cr = Me.GridRange.MouseRow
+        cc = Me.GridRange.MouseCol
         ' The detail view is cleared even when the click lands on a fixed row or column and
         ' returns early.
         Me.ClearDistributionGridView()
@@ -41,11 +41,11 @@ Partial Public Class DistributionExplorer
         If vsel Then Return
         vsel = cc = 2
         If vsel Then
-            Me.RangeFlex.Select(cr, cc)
-            bChecked = CBool(Me.RangeFlex(cr, 2))
+            Me.GridRange.Select(cr, cc)
+            bChecked = CBool(Me.GridRange(cr, 2))
             ' The check cell is flipped in place, so a second click on the same range restores
             ' its previous state.
-            Me.RangeFlex(cr, 2) = Not bChecked
+            Me.GridRange(cr, 2) = Not bChecked
         End If
         Me.ClearDistributionGridView()
         Me.OnDistributionRangeSelectChanged(Nothing, EventArgs.Empty)
@@ -58,10 +58,10 @@ Partial Public Class DistributionExplorer
     ''' </summary>
     Private Sub ClearRangeGraph()
         Try
-            Me.RangeGraphCtrl.ChartGroups(0).ChartData.SeriesList.Clear()
-            Me.RangeGraphCtrl.ChartGroups(1).ChartData.SeriesList.Clear()
-            Me.RangeGraphCtrl.Header.Text = ""
-            Me.RangeGraphCtrl.Header.Visible = False
+            Me.Graph2DRange.ChartGroups(0).ChartData.SeriesList.Clear()
+            Me.Graph2DRange.ChartGroups(1).ChartData.SeriesList.Clear()
+            Me.Graph2DRange.Header.Text = ""
+            Me.Graph2DRange.Header.Visible = False
         Catch ex As Exception
         End Try
     End Sub
@@ -83,7 +83,7 @@ Partial Public Class DistributionExplorer
 
             Dim LabelX As Cydalio.Win.OLAP.DistributionRange
             Dim Chart As ChartDataSeries
-            Chart = CType(Me.RangeGraphCtrl.ChartGroups(0).ChartData.SeriesList.AddNewSeries(), ChartDataSeries)
+            Chart = CType(Me.Graph2DRange.ChartGroups(0).ChartData.SeriesList.AddNewSeries(), ChartDataSeries)
             Dim MyXSeries(oMemberTotals - 1), MyY(oMemberTotals - 1) As Double
             ' Seeded with the opposite extremes so the first range sets both bounds.
             Dim MinYValue As Double = Double.MaxValue
@@ -99,7 +99,7 @@ Partial Public Class DistributionExplorer
             Next
             I = 0
             For Each LabelX In MyDistributionAnalysis.Ranges
-                MyY(I) = CType(LabelX, DistributionRange).Cells
+                MyY(I) = CType(LabelX, DistributionRange).Cells.Count
                 MinYValue = Math.Min(MinYValue, MyY(I))
                 MaxYValue = Math.Max(MaxYValue, MyY(I))
                 TotalY += MyY(I)
@@ -110,7 +110,7 @@ Partial Public Class DistributionExplorer
             Chart.X.CopyDataIn(MyXSeries)
             Chart.Y.CopyDataIn(MyY)
 
-            With CType(Me.RangeGraphCtrl.ChartArea.AxisX, Axis)
+            With CType(Me.Graph2DRange.ChartArea.AxisX, Axis)
                 .AnnoMethod = AnnotationMethodEnum.ValueLabels
                 .AutoMin = True
                 .AutoMax = True
@@ -137,7 +137,7 @@ Partial Public Class DistributionExplorer
                 End If
             End With
 
-            With CType(Me.RangeGraphCtrl.ChartArea.AxisY, Axis)
+            With CType(Me.Graph2DRange.ChartArea.AxisY, Axis)
                 .AnnoMethod = AnnotationMethodEnum.Values
                 .AnnoFormat = FormatEnum.NumericManual
                 .AutoMin = True

@@ -7,7 +7,7 @@ Partial Public Class DistributionExplorer
     ''' Fills the range grid with the ranges of the window's chosen distribution: a header row (No,
     ''' Low, Color, High, Cells), then one row per range holding its bounds, its colour (the cell's
     ''' back colour, checked as the range is selected) and its cell count; each row keeps its range
-    ''' (UserData) for CheckValues.
+    ''' (UserData) for CheckValues; the Range data and Graph pages then show them (RefreshDistributionView).
     ''' </summary>
     Friend Sub LoadRanges()
         Dim MyDistributionAnalysis As IDistributionAnalysis = Me.DistributionAnalysis
@@ -37,6 +37,38 @@ Partial Public Class DistributionExplorer
         End If
         Me.GridRange.Visible = True
         mvarIsPreparingRangeGrid = False
+        Me.RefreshDistributionView()
+    End Sub
+
+    ''' <summary>
+    ''' What a click on the range grid (OnGridRangeMouseUp) runs and no piece held, written plainly: the range data grid
+    ''' and the range graph are emptied; a range checked or cleared passes its check to the range (CheckValues); the
+    ''' range data grid then lists the ranges' cells (PrepareRangeAnalysisGrid) and the graph charts each range's count.
+    ''' </summary>
+    Private Sub ClearDistributionGridView()
+        Me.GridRangeAnalysis.Rows.Count = Me.GridRangeAnalysis.Rows.Fixed
+        Me.ClearRangeGraph()
+    End Sub
+
+    Private Sub OnDistributionRangeSelectChanged(ByVal MySender As Object, ByVal e As EventArgs)
+        Me.CheckValues()
+    End Sub
+
+    ''' <summary>
+    ''' The styles PrepareRangeAnalysisGrid looks up by name, which no piece made (its PrepareData), written plainly: the
+    ''' range data grid takes the pivot table's column header and data styles, its subtotals the row header style and its
+    ''' numbers the data style.
+    ''' </summary>
+    Private Sub PrepareData(ByVal MyPivotTable As Cydalio.Win.OLAP.PivotTable)
+        For Each MyNames As String() In {({"FixedColumnHeaderStyle", "FixedColumnHeaderStyle"}), ({"DataStyle", "DataStyle"}), ({"SSubtotal0", "FixedRowHeaderStyle"}), ({"NumStyle", "DataStyle"})}
+            Dim MyStyle As CellStyle = Me.GridRangeAnalysis.Styles.Add(MyNames(0))
+            If MyPivotTable.Styles(MyNames(1)) IsNot Nothing Then MyStyle.MergeWith(MyPivotTable.Styles(MyNames(1)))
+        Next
+    End Sub
+
+    Private Sub RefreshDistributionView()
+        Me.PrepareRangeAnalysisGrid()
+        If Me.DistributionAnalysis IsNot Nothing Then Me.PrepareRangeGraph(Me.DistributionAnalysis)
     End Sub
 
 End Class

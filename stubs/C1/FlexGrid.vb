@@ -2102,7 +2102,7 @@ Namespace C1.Win.C1FlexGrid
             Return String.Compare(a.ToString(), b.ToString(), StringComparison.CurrentCulture)
         End Function
 
-        ''' <summary>Inserts a total row (a tree node of the level) for each group of equal values in column groupOn.</summary>
+        ''' <summary>Inserts a total row (a tree node of the level) for each group of equal values in column groupOn, captioned (the row's Caption and its groupOn cell) with the caption given; a group whose total row of that level an earlier call made (a total of another column) gets this column's total in that row.</summary>
         Public Sub Subtotal(aggregate As AggregateEnum, level As Integer, groupOn As Integer, totalOn As Integer, caption As String)
             Subtotal(aggregate, level, groupOn, groupOn, totalOn, caption)
         End Sub
@@ -2125,12 +2125,23 @@ Namespace C1.Win.C1FlexGrid
                     If Not Rows(r).IsNode AndAlso IsNumeric(Rows(r).Cells(totalOn)) Then values.Add(CDbl(Rows(r).Cells(totalOn)))
                     r += 1
                 End While
+                Dim text = If(caption Is Nothing, key, String.Format(caption, key))
+                Dim prev = If(SubtotalPosition = SubtotalPositionEnum.AboveData, first - 1, r)
+                While SubtotalPosition = SubtotalPositionEnum.AboveData AndAlso prev >= Rows.Fixed AndAlso Rows(prev).IsNode AndAlso Rows(prev).mLevel > level
+                    prev -= 1
+                End While
+                If prev >= Rows.Fixed AndAlso prev < Rows.Count AndAlso Rows(prev).mIsSubtotal AndAlso Rows(prev).mLevel = level AndAlso Equals(Rows(prev).Cells(groupFrom), text) Then
+                    Rows(prev).Cells(totalOn) = AggregateOf(aggregate, values)
+                    If prev = r Then r += 1
+                    Continue While
+                End If
                 Dim at = If(SubtotalPosition = SubtotalPositionEnum.AboveData, first, r)
                 Dim node = Rows.Insert(at)
                 node.mIsNode = True
                 node.mIsSubtotal = True
                 node.mLevel = level
-                node.Cells(groupFrom) = If(caption Is Nothing, key, String.Format(caption, key))
+                node.Cells(groupFrom) = text
+                node.Caption = text
                 node.Cells(totalOn) = AggregateOf(aggregate, values)
                 r += 1
             End While

@@ -12,7 +12,7 @@ Imports Xunit
 ''' measure's cells by the range of the distribution each value falls in, and a Low Area segment count splits the low area
 ''' into that many ranges and colours the cells again; its Reference Point group's Median splits the ranges at the median;
 ''' Select All and UnCheck All select every range in the distribution explorer or none; the chosen measure's Remove item
-''' takes the colours off again.
+''' takes the colours off again; the explorer's Range Data lists each range's cells and its graph charts their count.
 ''' </summary>
 Public Class DistributionRibbonTests
     Inherits SampleWindowTests
@@ -146,6 +146,25 @@ Public Class DistributionRibbonTests
         MyTimer.Start()
         MyButton.PerformClick()
         MyTimer.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub RangeDataListsEachRangesCellsAndTheGraphChartsTheirCount()
+        Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+        Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
+
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionShowRangeData").PerformClick()
+
+        Dim MyData As C1.Win.C1FlexGrid.C1FlexGrid = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(mvarWindow.DistributionExplorer).Single(Function(g) g.Name = "GridRangeAnalysis")
+        Dim MyListed As String() = Enumerable.Range(MyData.Rows.Fixed, MyData.Rows.Count - MyData.Rows.Fixed).Where(Function(r) Not MyData.Rows(r).IsNode).Select(Function(r) CStr(MyData(r, 1)) & "|" & CStr(MyData(r, 2))).ToArray()
+        Assert.Equal(MyAnalysis.Ranges.SelectMany(Function(g) g.Cells.Select(Function(c) g.Caption & "|" & c.Caption)).ToArray(), MyListed)
+        Assert.Equal(MyAnalysis.Ranges.Last().Caption & "|April 2024 - Quantity", MyListed.Last())
+        Dim MyChart As C1.Win.C1Chart.C1Chart = FindAll(Of C1.Win.C1Chart.C1Chart)(mvarWindow.DistributionExplorer).Single()
+        Dim MyCounts As C1.Win.C1Chart.ChartDataArray = MyChart.ChartGroups(0).ChartData.SeriesList(0).Y
+        Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
     ''' <summary>Each value of the table's data column lies in one range of the analysis and its cell has that range's colour.</summary>
