@@ -165,6 +165,7 @@ Partial Public Class PowerDAXEditor
     End Sub
 
     Private Sub OnActiveTextAreaKeyUp(sender As Object, e As KeyEventArgs)
+        InitialiseRibbon()
     End Sub
 
     Private Sub OnActiveTextAreaKeyDown(sender As Object, e As KeyEventArgs)

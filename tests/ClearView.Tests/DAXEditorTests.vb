@@ -67,10 +67,20 @@ Public Class DAXEditorTests
         End Try
     End Sub
 
+    ''' <summary>Types the DAX into the emptied editor as the keyboard's messages reach it (key down, the character, key up); Execute, enabled by then, is clicked.</summary>
     Private Shared Sub Execute(ByVal MyEditor As PowerDAXEditor, ByVal MyDAX As String)
-        CType(Member(MyEditor, "MdxEditor"), Control).Text = MyDAX
-        MyEditor.InitialiseRibbon()
-        CType(Member(MyEditor, "MenuExecute"), C1.Win.C1Ribbon.RibbonButton).PerformClick()
+        Dim MyArea As Control = CType(Member(MyEditor, "MdxEditor"), Cydalio.Win.Controls.MdxEditor).ActiveTextAreaControl.TextArea
+        Dim MyWndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+        MyArea.Text = ""
+        For Each MyChar As Char In MyDAX
+            Dim MyKey As New IntPtr(If(Char.IsLetterOrDigit(MyChar) OrElse MyChar = " "c, AscW(Char.ToUpper(MyChar)), 0))
+            For Each MyMessage As Message In {Message.Create(MyArea.Handle, &H100, MyKey, IntPtr.Zero), Message.Create(MyArea.Handle, &H102, New IntPtr(AscW(MyChar)), IntPtr.Zero), Message.Create(MyArea.Handle, &H101, MyKey, IntPtr.Zero)}
+                MyWndProc.Invoke(MyArea, {MyMessage})
+            Next
+        Next
+        Dim MyExecute As C1.Win.C1Ribbon.RibbonButton = CType(Member(MyEditor, "MenuExecute"), C1.Win.C1Ribbon.RibbonButton)
+        Assert.True(MyExecute.Enabled)
+        MyExecute.PerformClick()
     End Sub
 
     <Fact>
