@@ -167,12 +167,21 @@ Public Class CalculatedMemberTests
                     Dim MyFunctions As C1.Win.C1InputPanel.InputComboBox = CType(DialogItem(d, "ComboBoxFunction"), C1.Win.C1InputPanel.InputComboBox)
                     MyFunctions.SelectedIndex = MyFunctions.Items.IndexOf(MyFunctions.Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(o) o.Text = "TopCount"))
                     Assert.Equal("Sales Amount", DialogItem(d, "TextBoxMeasure").Text)
-                    CType(DialogItem(d, "txtValue"), C1.Win.C1InputPanel.InputNumericBox).Value = 2D
+                    ' Select... picks Quantity from the cube's measures
+                    WhenShown(Of DialogSelectMeasure)(
+                        Sub(p)
+                            Dim MyTree As TreeView = CType(Member(p, "tvAvailableMembers"), TreeView)
+                            Raise(MyTree, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(FindNode(MyTree.Nodes, Function(n) n.Text = "Quantity"), MouseButtons.Left, 1, 2, 2))
+                            StatusButton(p, "ButtonOK").PerformClick()
+                        End Sub)
+                    CType(DialogItem(d, "ButtonSelectMeasure"), C1.Win.C1InputPanel.InputButton).PerformClick()
+                    Assert.Equal("Quantity", DialogItem(d, "TextBoxMeasure").Text)
+                    CType(DialogItem(d, "txtValue"), C1.Win.C1InputPanel.InputNumericBox).Value = 1D
                     StatusButton(d, "ButtonOK").PerformClick()
                 End Sub)
             Wait()
-            ' the two best-selling categories, as the query's TopCount gives them
-            Assert.Equal(MyFirst.Take(3), Cells())
+            ' the category that sold the most pieces, as the query's TopCount by Quantity gives it
+            Assert.Equal({MyFirst(0), MyFirst(2)}, Cells())
             Assert.Contains("TopCount", CStr(mvarWindow.PivotTable.ParserBuilder))
         Finally
             Unregister()

@@ -47,33 +47,6 @@ Partial Public Class FormFunctions
 
     End Sub
 
-    Private Sub OnButtonSelectMeasure(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
-        ' Without a cube there is nothing to pick from, so the button does nothing.
-        If mvarCube Is Nothing Then Exit Sub
-
-        Using dialog = New DialogSelectMeasure(mvarCube, comboBoxFunction.Text)
-            dialog.VisualStyle = Me.VisualStyle
-            ' CType throws InvalidCastException if the grid is bound to anything other than
-            ' PivotMeasures; Nothing passes through.
-            dialog.Initialize(CType(multiGridFunction.DataSource, PivotMeasures))
-            dialog.ShowDialog(Me)
-
-            If dialog.DialogOk AndAlso dialog.Measure IsNot Nothing Then
-                textExpressionFunction.Text = dialog.Measure.UniqueName
-                textExpressionFunction.Tag = dialog.Measure
-            End If
-
-            ' Checked after Measure, so when the dialog returns both, Selected and its
-            ' CurrentMember are what the text box keeps.
-            If dialog.DialogOk AndAlso dialog.Selected IsNot Nothing Then
-                textExpressionFunction.Text = dialog.Selected.CurrentMember
-                textExpressionFunction.Tag = dialog.Selected
-            End If
-        End Using
-
-    End Sub
-
     Private Sub ButtonAddMembers_Click(ByVal MySender As System.Object, ByVal e As System.EventArgs)
 
         Dim mvarHierarchy As Hierarchy

@@ -41,6 +41,29 @@ Partial Public Class FormFunctions
 
     End Sub
 
+    Private Sub OnButtonSelectMeasure(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSelectMeasure.Click
+
+        ' Without a cube there is nothing to pick from, so the button does nothing.
+        If mvarCube Is Nothing Then Exit Sub
+
+        Using dialog = New DialogSelectMeasure(mvarCube, Me.ColorSchema)
+            dialog.Initialize(mvarPivotMeasures)
+            dialog.ShowDialog(Me)
+
+            If dialog.DialogOk AndAlso dialog.Measure IsNot Nothing Then
+                TextBoxMeasure.Text = dialog.Measure.Caption
+                TextBoxMeasure.Tag = dialog.Measure
+            End If
+
+            ' Checked after Measure: a measure of the grid is what the text box keeps.
+            If dialog.DialogOk AndAlso dialog.PivotMeasure IsNot Nothing Then
+                TextBoxMeasure.Text = dialog.PivotMeasure.Caption
+                TextBoxMeasure.Tag = dialog.PivotMeasure
+            End If
+        End Using
+
+    End Sub
+
     Public ReadOnly Property PivotMeasures() As PivotMeasures
         Get
             Return mvarPivotMeasures
