@@ -144,6 +144,8 @@ Partial Public Class StartPage
         ' OnNodePropertyChanged.
         AddHandler tmpSuperTab.PropertyChanged, AddressOf Me.OnNodePropertyChanged
         Me.DefineNodeSize()
+        ' The new node is placed in its level, so it is drawn and hit where it stands.
+        Me.Recalculate()
         Me.StartPageContainer.Invalidate(MyLevel.Bounds, True)
     End Select
   End Sub

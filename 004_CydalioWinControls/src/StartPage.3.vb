@@ -73,7 +73,7 @@ Partial Public Class StartPage
 			MyRectangle = New Rectangle(0, MaxY, MyWidth, Me.mvarLevelHeight)
 
 			MyLevel.Bounds = MyRectangle
-			MyLevel.DrawBounds = New Rectangle(-1, -1, -999, -999)
+			MyLevel.DrawBounds = MyRectangle
 			MyLevel.Index = LevelIndex
 
 			'Recalculate Children
@@ -85,6 +85,9 @@ Partial Public Class StartPage
 		Next
 
 		Me.AutoScrollMinSize = New Size(MyWidth, MaxY)
+		' Every level is laid out, so the hit tests of a scrolled page walk them all.
+		Me.mvarStartLevel = 0
+		Me.mvarEndLevel = LevelIndex - 1
 
 	End Sub
 
@@ -105,7 +108,7 @@ Partial Public Class StartPage
 			NodeRectangle = New Rectangle(LeftBound, UpperBound, Me.mvarNodeWidth, MyRectangle.Height - 2)
 
 			node.Bounds = NodeRectangle
-			node.DrawBounds = New Rectangle(-1, -1, -999, -999)
+			node.DrawBounds = NodeRectangle
 			node.Index = OldNodeIndex
 
 			LeftBound = LeftBound + Me.mvarNodeWidth + Me.mvarNodeHSpace

@@ -122,7 +122,7 @@ Partial Public Class StartPage
 
     ''' <summary>
     ''' Paints the page: the background from BackColor1 to BackColor2, then each level's nodes
-    ''' with their captions, moved by the scroll position.
+    ''' with their captions (in the page's ForeColor where a node has none), moved by the scroll position.
     ''' </summary>
     Protected Overridable Sub OnStartPageContainerPaint(ByVal sender As Object, ByVal e As PaintEventArgs)
         Dim MyArea As Rectangle = Me.StartPageContainer.ClientRectangle
@@ -137,7 +137,7 @@ Partial Public Class StartPage
         For Each MyLevel As StartPageLevel In mvarSuperLevels
             DrawNodes(MyLevel, e)
             For Each MyNode As StartPageNode In MyLevel.StartPageNodes
-                Using MyTextBrush As New SolidBrush(MyNode.ForeColor)
+                Using MyTextBrush As New SolidBrush(If(MyNode.ForeColor.IsEmpty, Me.ForeColor, MyNode.ForeColor))
                     Using MyFormat As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter}
                         e.Graphics.DrawString(MyNode.Caption, If(MyNode.Font, Me.NodeFont), MyTextBrush, MyNode.Bounds, MyFormat)
                     End Using

@@ -247,10 +247,17 @@ Public Class SolutionsExplorerTests
         Try
             OpenSolution()
             Dim MyFile As SolutionFile = CType(Node(Path.GetFileName(mvarFolder), "Reports", "Sub", "Saved").Tag, SolutionFile)
-            ' The report dropped on the start page's start-up level, as its explorer hands a drop on.
-            Dim MyStartPage As DockStartPage = FindAll(Of DockStartPage)(mvarWindow).Single()
-            Dim MyLevel As Cydalio.Win.Controls.StartPageLevel = CType(GetType(DockStartPage).GetProperty("SPLStartUp", All).GetValue(MyStartPage), Cydalio.Win.Controls.StartPageLevel)
-            GetType(DockStartPage).GetMethod("InvokeNodePropertyChanged", All).Invoke(MyStartPage, {MyLevel.StartPageNodes(0), Cydalio.Win.Controls.StartPage.PropertyEnum.Value, MyFile})
+            ' The report dragged from the explorer (the data object its ItemDrag makes) over the start page's "Start up reports" and dropped.
+            Dim MyContainer As Control = FindAll(Of Cydalio.Win.Controls.StartPageContainer)(mvarWindow).Single()
+            Dim MyNode As Cydalio.Win.Controls.StartPageNode = FindAll(Of StartPageExplorer)(mvarWindow).Single().StartPageLevels.Cast(Of Cydalio.Win.Controls.StartPageLevel)().SelectMany(Function(l) l.StartPageNodes.Cast(Of Cydalio.Win.Controls.StartPageNode)()).Single(Function(n) n.Caption = "Start up reports")
+            Dim MyPoint As Drawing.Point = MyContainer.PointToScreen(New Drawing.Point(MyNode.Bounds.X + 5, MyNode.Bounds.Y + 5))
+            Dim MyData As New DataObject()
+            MyData.SetData(GetType(SolutionFile), MyFile)
+            Dim MyDrag As New DragEventArgs(MyData, 0, MyPoint.X, MyPoint.Y, DragDropEffects.Copy, DragDropEffects.None)
+            GetType(Control).GetMethod("OnDragOver", All).Invoke(MyContainer, {MyDrag})
+            Assert.Equal(DragDropEffects.Copy, MyDrag.Effect)
+            GetType(Control).GetMethod("OnDragDrop", All).Invoke(MyContainer, {MyDrag})
+            Assert.Contains("Saved", MyNode.StartPageLevel.StartPageNodes.Cast(Of Cydalio.Win.Controls.StartPageNode)().Select(Function(n) n.Caption))
 
             Using MyNext As PowerPanels = PowerPanels.CreateInstance(New String() {}, Cydalio.Common.Constants.LicenseEnum.ClearView_Professional)
                 MyNext.Show()
