@@ -173,12 +173,12 @@ Partial Public Class PowerPanels
     End Sub
 
     ''' <summary>
-    ''' The number of panels in the current panel group (0 without one).
+    ''' The number of panels of the current sheet, in all its groups (0 without one).
     ''' </summary>
     Private ReadOnly Property PanelCount() As Integer
         Get
-            If Me.CurrentPanelViewer Is Nothing Then Return 0
-            Return Me.CurrentPanelViewer.SmartPanels.Count
+            If Me.CurrentSheet Is Nothing Then Return 0
+            Return Me.CurrentSheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().Sum(Function(MyViewer) MyViewer.SmartPanels.Count)
         End Get
     End Property
 

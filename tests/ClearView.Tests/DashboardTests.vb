@@ -39,6 +39,18 @@ Public Class DashboardTests
     End Sub
 
     <Fact>
+    Public Sub InsertOffersTheDataReportsInAPanelOfTheDefaultDashboard()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        Dim MyHeader As CPHeader = Panels()(0).CPHeaders(0)
+        GetType(CPHeaderControl).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Panels()(0), New Object() {New MouseEventArgs(MouseButtons.Right, 1, MyHeader.DrawBounds.X + 5, MyHeader.DrawBounds.Y + 5, 0)})
+        MyHeader.PopupMenu.Close()
+        Dim MyInsert As ToolStripMenuItem = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem)().Any(Function(i) i.Text = "Web Page..."))
+        Assert.Equal({"Olap Report (By Designer)...", "Olap Report (By Editor)...", "Segmentation Analysis Report...", "Rank Trend Analysis Report...", "Sql Report...", "DAX Report...", "Web Page...", "Reporting Services Report..."},
+                     MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Where(Function(i) i.Enabled).Select(Function(i) i.Text))
+    End Sub
+
+    <Fact>
     Public Sub NewWindowOpensTheDocumentAsItIsNow()
         PasteIntoDashboard()
         Click("RSBNewWindow")
