@@ -615,7 +615,10 @@ Namespace C1.C1Preview
         Protected Overrides Sub OnBeginPrint(e As PrintEventArgs)
             MyBase.OnBeginPrint(e)
             If mPageSlices.Count = 0 Then Generate()
-            DefaultPageSettings.Landscape = PageLayouts.Default.PageSettings.Landscape
+            ' the print job takes the layout's orientation and paper (hundredths of an inch)
+            Dim s = PageLayouts.Default.PageSettings
+            DefaultPageSettings.Landscape = s.Landscape
+            DefaultPageSettings.PaperSize = New PaperSize("Custom", CInt(s.Width.ConvertUnit(UnitTypeEnum.Inch) * 100), CInt(s.Height.ConvertUnit(UnitTypeEnum.Inch) * 100))
             mPrintIndex = 0
         End Sub
 
@@ -707,7 +710,11 @@ Namespace C1.C1Preview
             MyBase.OnBeginPrint(e)
             mIndex = 0
             mArgs = e
-            If Items.Count > 0 Then Items(0).OnBeginPrintFor(e)
+            If Items.Count = 0 Then Return
+            Items(0).OnBeginPrintFor(e)
+            ' the job is sized from this document's own settings: those of the first document's layout
+            DefaultPageSettings.Landscape = Items(0).DefaultPageSettings.Landscape
+            DefaultPageSettings.PaperSize = Items(0).DefaultPageSettings.PaperSize
         End Sub
         Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
             MyBase.OnPrintPage(e)
