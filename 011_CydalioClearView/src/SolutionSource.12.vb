@@ -124,8 +124,7 @@ Partial Public Class SolutionSource
 
 #Region " Menu Paste "
     ''' <summary>
-    ''' Pasting does not clear the pending item and never looks at its Cut or Copy operation, so the
-    ''' same item can be pasted again.
+    ''' A copied item stays pending, so it can be pasted again; a cut one moves (RemoveCutItem).
     ''' </summary>
     Private Sub OnMenuPaste(ByVal MySender As Object, ByVal e As EventArgs)
         Dim oMenuItem As ToolStripMenuItem
@@ -240,6 +239,7 @@ Partial Public Class SolutionSource
 
                                 ' Add Empty Node
                                 mvarSelectedNode.Nodes.Add(vNode)
+                                RemoveCutItem()
                             End If
 
                         Case mvarPPCopyObject.Tag.GetType() Is GetType(SolutionFile)
@@ -264,6 +264,7 @@ Partial Public Class SolutionSource
                                 End If
 
                                 mvarSelectedNode.Nodes.Add(oTreeNode)
+                                RemoveCutItem()
                             End If
                     End Select
 
@@ -276,6 +277,35 @@ Partial Public Class SolutionSource
                 Exit Sub
         End Select
 
+    End Sub
+
+    ''' <summary>
+    ''' Once the copy of a cut file or folder stands in the target, the item goes from disk, from its
+    ''' folder's list and from the tree, and nothing is left to paste. A copied item stays.
+    ''' </summary>
+    Private Sub RemoveCutItem()
+        If mvarPPCopyObject.Operation <> PPCopyObject.OperationEnum.Cut Then Exit Sub
+        If TypeOf mvarPPCopyObject.Tag Is SolutionFile Then
+            Dim MyFile As SolutionFile = CType(mvarPPCopyObject.Tag, SolutionFile)
+            IO.File.Delete(MyFile.FullName)
+            MyFile.SolutionFolder.SolutionFiles.Remove(MyFile)
+        Else
+            Dim MyFolder As SolutionFolder = CType(mvarPPCopyObject.Tag, SolutionFolder)
+            IO.Directory.Delete(MyFolder.DisplayLocation, True)
+            MyFolder.Parent.SolutionFolders.Remove(MyFolder)
+        End If
+        RemoveTaggedNode(Me.Nodes, mvarPPCopyObject.Tag)
+        mvarPPCopyObject = Nothing
+    End Sub
+
+    Private Sub RemoveTaggedNode(ByVal MyNodes As TreeNodeCollection, ByVal MyTag As Object)
+        For Each MyNode As TreeNode In MyNodes
+            If MyNode.Tag Is MyTag Then
+                MyNode.Remove()
+                Exit Sub
+            End If
+            RemoveTaggedNode(MyNode.Nodes, MyTag)
+        Next
     End Sub
 #End Region ' Menu Paste
 

@@ -101,9 +101,17 @@ Partial Public Class SolutionSource
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the report file's name, location, size and last change, as the Report Servers
+    ''' explorer's Properties shows a server's.
+    ''' </summary>
     Private Sub OnMenuProperties(ByVal MySender As Object, ByVal e As System.EventArgs)
-
-
+        If Not TypeOf MySender Is ToolStripMenuItem OrElse Not TypeOf CType(MySender, ToolStripMenuItem).Tag Is Cydalio.Solutions.SolutionFile Then Exit Sub
+        Dim MyFile As Cydalio.Solutions.SolutionFile = CType(CType(MySender, ToolStripMenuItem).Tag, Cydalio.Solutions.SolutionFile)
+        Dim MyInfo As New IO.FileInfo(MyFile.FullName)
+        MessageBox.Show("Name: " & MyFile.Name & Environment.NewLine & "Location: " & MyFile.Location & Environment.NewLine &
+                        "Size: " & MyInfo.Length.ToString("N0") & " bytes" & Environment.NewLine & "Last change: " & MyInfo.LastWriteTime.ToString(),
+                        My.Resources.PowerPanels.ELEMENT_PROPERTIES, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
 #End Region

@@ -58,7 +58,8 @@ Partial Public Class SolutionSource
 
             If blnres = True Then
 
-                objnew = New SolutionFolder(objsol, objfld, objfrm.ItemLocation)
+                ' The location as the disk lists it, so the parent's folders, read from disk when it had none, hold it once.
+                objnew = New SolutionFolder(objsol, objfld, New IO.DirectoryInfo(objfrm.ItemLocation).FullName)
 
             End If
 

@@ -178,6 +178,10 @@ Public Class SolutionsExplorerTests
             ClickMenu(Node(MyName, "Reports"), "New", "New Folder...")
             Assert.True(Directory.Exists(Path.Combine(MyReports, "Made")))
             Assert.Contains("Made", Texts(Node(MyName, "Reports")))
+            ' The first subfolder made in a folder not opened yet shows once.
+            AnswerDialog(Of DialogFolder)("txtName", "Inner")
+            ClickMenu(Node(MyName, "Reports").Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Made"), "New", "New Folder...")
+            Assert.Equal({"Inner"}, Texts(Node(MyName, "Reports", "Made")))
 
             ClickMenu(Node(MyName, "Reports", "Sub"), "Rename")
             AnswerMessage("OK")
@@ -186,10 +190,29 @@ Public Class SolutionsExplorerTests
             TypeLabel(Node(MyName, "Reports", "Sub"), "Renamed")
             Assert.True(File.Exists(Path.Combine(MyReports, "Renamed", "Saved.Cydalio")))
 
-            ClickMenu(Node(MyName, "Reports", "Renamed", "Saved"), "Copy")
+            ' A cut file and a cut folder move: each goes from its old place, on disk and in the tree.
+            ClickMenu(Node(MyName, "Reports", "Renamed", "Saved"), "Cut")
             ClickMenu(Node(MyName, "Reports", "Made"), "Paste")
             Assert.True(File.Exists(Path.Combine(MyReports, "Made", "Saved.Cydalio")))
+            Assert.False(File.Exists(Path.Combine(MyReports, "Renamed", "Saved.Cydalio")))
+            Assert.Equal({"Inner", "Saved"}, Texts(Node(MyName, "Reports", "Made")))
+            Assert.Empty(Texts(Node(MyName, "Reports", "Renamed")))
+            ClickMenu(Node(MyName, "Reports", "Made", "Inner"), "Cut")
+            ClickMenu(Node(MyName, "Reports", "Renamed"), "Paste")
+            Assert.False(Directory.Exists(Path.Combine(MyReports, "Made", "Inner")))
             Assert.Equal({"Saved"}, Texts(Node(MyName, "Reports", "Made")))
+            Assert.Equal({"Inner"}, Texts(Node(MyName, "Reports", "Renamed")))
+
+            ' Properties shows the file's name, location, size and last change.
+            Dim MyProperties As String = Nothing
+            WhenShown(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f)
+                                                                         MyProperties = CStr(f.GetType.GetField("msgbox_text", All).GetValue(f))
+                                                                         f.Close()
+                                                                     End Sub)
+            ClickMenu(Node(MyName, "Reports", "Made", "Saved"), "Properties")
+            Dim MyInfo As New FileInfo(Path.Combine(MyReports, "Made", "Saved.Cydalio"))
+            Assert.Equal("Name: Saved" & Environment.NewLine & "Location: " & MyInfo.DirectoryName & Environment.NewLine & "Size: " & MyInfo.Length.ToString("N0") & " bytes" &
+                         Environment.NewLine & "Last change: " & MyInfo.LastWriteTime.ToString(), MyProperties)
 
             AnswerMessage("Yes")
             ClickMenu(Node(MyName, "Reports", "Made", "Saved"), "Delete")
