@@ -111,6 +111,8 @@ Public Class ParameterTests
         Dim MyReopened As PivotParameter = mvarWindow.PivotTable.PivotParameters.Single()
         Assert.NotSame(MyParameter, MyReopened)
         Assert.Equal({"Measure", "[Measures].[Sales Amount]", "[Measures].[Quantity]"}, {MyReopened.Name, MyReopened.DefaultValue, MyReopened.CurrentValue})
+        ' the parameter strip shows the reopened report's parameter, as after Create
+        Assert.Same(MyReopened, ParameterItem("RGParametersList", "...").Tag)
         Assert.Equal("Sales Amount", Column(1)(0))
         CType(ParameterItem("RGParametersList", "View Report"), RibbonButton).PerformClick()
         Wait()

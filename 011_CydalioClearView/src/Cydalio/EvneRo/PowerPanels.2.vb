@@ -529,6 +529,9 @@ Namespace Global.Cydalio.ClearView
                         InitialiseRibbon()
                     End If
 
+                    ' A table read from a report file brings its parameters: the strip shows them, as OnPanelchanged does.
+                    If MySender.PivotParameters.Count > 0 Then ShowParametersStrip(False)
+
                     ' Cell actions are only switched on here. EndCalculation is the place that
                     ' switches them off.
                     If MySender.IsCellSelected Then
