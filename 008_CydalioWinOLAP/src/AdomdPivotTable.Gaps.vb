@@ -605,6 +605,14 @@ Partial Public Class AdomdPivotTable
             Case PivotTableOperations.IconSets_None, PivotTableOperations.IconSets_Series, PivotTableOperations.IconSets_Set
                 ' The measure's icon set applies to nothing, to each series or to the whole set.
                 If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
+                ' A new icon set takes the bands the rules dialog shows before any edit: Rule1 0 to 20 percent ... Rule5 80 to 100.
+                Dim MyRules As Cydalio.Olap.Data.IconSetFormattingRules = CType(MyObject, Cydalio.Olap.Data.PivotMeasure).IconSetFormatting.IconSetFormattingRules
+                If MyRules.Count = 0 AndAlso MyOperation <> PivotTableOperations.IconSets_None Then
+                    For MyIndex As Integer = 0 To 4
+                        MyRules.Add(New Cydalio.Olap.Data.IconSetFormattingRule With {.Rule = CType(MyIndex, Cydalio.Olap.Data.IconSetsRuleEnum), .Operator1 = Cydalio.Olap.Data.IconSetsRuleOperatorEnum.GreaterThanorEqual, .Value1 = 20 * MyIndex,
+                                    .Operator2 = Cydalio.Olap.Data.IconSetsRuleOperatorEnum.LessThanorEqual, .Value2 = 20 * (MyIndex + 1), .Type = Cydalio.Olap.Data.IconSetsRuleTypeEnum.Percentage})
+                    Next
+                End If
                 CType(MyObject, Cydalio.Olap.Data.PivotMeasure).IconSetFormatting.IconSetAppliesEnum = If(MyOperation = PivotTableOperations.IconSets_Set, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Set, If(MyOperation = PivotTableOperations.IconSets_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_Series, Cydalio.Olap.Data.IconSetAppliesEnum.ISA_None))
                 Me.DisplayIconSets(CType(MyObject, Cydalio.Olap.Data.PivotMeasure))
             Case PivotTableOperations.Segmentation_Run

@@ -9,7 +9,7 @@ Imports Xunit
 ''' <summary>
 ''' The Icon Sets menu's View opens the selected cell's measure's icon set rules (DialogIconSetRules, a fifth of 0 to 100
 ''' percent to each of its five rules); Accept gives each of the measure's cells the icon of its rule, and None takes
-''' the icons off.
+''' the icons off; a new icon set takes the dialog's rules as they stand before any edit.
 ''' </summary>
 Public Class IconSetRulesTests
     Inherits SampleWindowTests
@@ -56,6 +56,21 @@ Public Class IconSetRulesTests
 
         Assert.True(MyShown)
         Assert.Equal(1, Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).Count(Function(r) MyTable.GetCellImage(r, MyTable.Cols.Fixed) IsNot Nothing))
+    End Sub
+
+    ''' <summary>Icon Sets Series on a measure with no icon set: it takes the five bands the rules dialog shows, and each of the measure's cells gets its band's icon.</summary>
+    <Fact>
+    Public Sub ANewIconSetTakesTheDialogsBandsAndMarksEachCell()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        MyTable.Select(MyTable.Rows.Fixed, MyTable.Cols.Fixed)
+        Dim MyMeasure As PivotMeasure = CType(MyTable.SelectedObject, PivotMeasure)
+        WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RBIconSetsSeries").PerformClick()
+
+        Assert.Equal({"0-20", "20-40", "40-60", "60-80", "80-100"}, MyMeasure.IconSetFormatting.IconSetFormattingRules.Select(Function(r) r.Value1 & "-" & r.Value2).ToArray())
+        Assert.All(Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed), Sub(r) Assert.NotNull(MyTable.GetCellImage(r, MyTable.Cols.Fixed)))
     End Sub
 
     ''' <summary>Runs MyWork on the icon set rules dialog once a click has opened it.</summary>
