@@ -600,7 +600,7 @@ Namespace C1.Win.C1InputPanel
             End Set
         End Property
         Public Sub PerformClick()
-            OnClick(EventArgs.Empty)
+            If Enabled Then OnClick(EventArgs.Empty)
         End Sub
         ''' <summary>The colour a colour button shows: its face is painted in it.</summary>
         Public Property Color As Color

@@ -217,9 +217,9 @@ Namespace C1.Win.C1Ribbon
             Return Text
         End Function
 
-        ''' <summary>Raises Click as if the user had clicked the item.</summary>
+        ''' <summary>Raises Click as if the user had clicked the item; a disabled item does nothing.</summary>
         Public Sub PerformClick()
-            OnClick(EventArgs.Empty)
+            If Enabled Then OnClick(EventArgs.Empty)
         End Sub
 
         Public Property Name As String

@@ -201,7 +201,7 @@ Public Class CalculatedMemberTests
                             Dim MyTree As TreeView = CType(Member(p, "tvAvailableMembers"), TreeView)
                             Dim MyLevel As TreeNode = MyTree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Category")
                             MyLevel.Expand()
-                            MyTree.SelectedNode = MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Bikes")
+                            Raise(MyTree, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MyLevel.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Bikes"), MouseButtons.Left, 1, 3, 3))
                             StatusButton(p, "ButtonOK").PerformClick()
                         End Sub)
                     CType(DialogItem(d, "ButtonChange"), C1.Win.C1InputPanel.InputButton).PerformClick()

@@ -37,6 +37,8 @@ Public Class RepositoryTests
         End Get
     End Property
 
+    Private mvarRegisterEnabled As Boolean
+
     ' The ribbon's Connect: the connection dialog with the login typed in; the explorer's node of the repository.
     Private Function Connect(ByVal MyPassword As String) As TreeNode
         mvarWindow.Show()
@@ -48,9 +50,9 @@ Public Class RepositoryTests
                                                  Member(f, "ButtonSelectDatabase").PerformClick()
                                                  Member(f, "CboDatabases").Text = "PowerPanelsRepository"
                                                  Member(f, "txtDSName").Text = "Repository " & mvarName
-                                                 If MyPassword <> "PowerPanels1" Then OnDialog("MessageBox", Sub(m) m.Close())
-                                                 Member(f, "ButtonOK").PerformClick()
-                                                 If MyPassword <> "PowerPanels1" Then OnDialog("FormConnectToRepository", Sub(c) Member(c, "ButtonCancel").PerformClick())
+                                                 ' A wrong login lists no database, so Register stays disabled: the user cancels.
+                                                 mvarRegisterEnabled = CBool(Member(f, "ButtonOK").Enabled)
+                                                 Member(f, If(mvarRegisterEnabled, "ButtonOK", "ButtonCancel")).PerformClick()
                                              End Sub)
         Member(mvarWindow, "RBRepositoryConnect").PerformClick()
         Return Explorer.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "Repository " & mvarName)
@@ -112,6 +114,7 @@ Public Class RepositoryTests
     <Fact>
     Public Sub TheRepositoryConnectsWithTheReadmeLoginAsAnAdministratorAndRefusesAWrongPassword()
         Assert.Null(Connect("wrong"))
+        Assert.False(mvarRegisterEnabled)
         Dim MyNode As TreeNode = Connect("PowerPanels1")
         Dim MyRepository As PowerPanelsRepository = CType(MyNode.Tag, PowerPanelsRepository)
         Assert.True(MyRepository.Authenticated)

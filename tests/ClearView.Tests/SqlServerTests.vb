@@ -103,6 +103,7 @@ Public Class SqlServerTests
                               MyTables = MyTablesNode.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
                               t.Text = Query
                               t.ActiveTextAreaControl.TextArea.SelectAll()
+                              Raise(t.ActiveTextAreaControl.TextArea, "OnKeyUp", New KeyEventArgs(Keys.End))
                               Member(e, "MenuExecute").PerformClick()
                               MyCells = Cells(CType(Member(e, "mvarSqlTable"), SQLTable))
                               e.Close()
@@ -122,6 +123,7 @@ Public Class SqlServerTests
             WithSqlEditor(Sub(e, t)
                               t.Text = "SELECT Amount FROM Sales GROUP BY"
                               t.ActiveTextAreaControl.TextArea.SelectAll()
+                              Raise(t.ActiveTextAreaControl.TextArea, "OnKeyUp", New KeyEventArgs(Keys.End))
                               OnMessage(Sub(m) MyMessage = m)
                               Member(e, "MenuExecute").PerformClick()
                               e.Close()

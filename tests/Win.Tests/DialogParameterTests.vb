@@ -20,7 +20,7 @@ Public Class DialogParameterTests
 
     <Fact>
     Public Sub AcceptWritesTheEditedFormBackOntoTheParameter()
-        Dim Year As New PivotParameter(Nothing) With {.Name = "Year", .Prompt = "Which year?", .StartPosition = 2,
+        Dim Year As New PivotParameter(Nothing) With {.Name = "Year", .Prompt = "Which year?", .DefaultValue = "2024", .StartPosition = 2,
             .SubstituteMode = PivotParameterSubstituteEnum.ParamSubstituteAll, .DefaultMode = PivotParameterDefaultEnum.ParamDefaultList}
         Year.DefaultList.Add(New PivotParameterSubstitutionItem With {.DisplayName = "2024", .KeyName = "[Date].[Year].&[2024]"})
 
@@ -53,8 +53,8 @@ Public Class DialogParameterTests
         Using MyDialog As New DialogParameterCurrentValue(Year, ColorSchemaEnum.Blue)
             MyDialog.Show()
             Find(Of TextBox)(MyDialog, "txtCurrentValue").Text = " [Date].[Year].&[2025] "
-            Dim MyBar = MyDialog.Controls.OfType(Of C1.Win.C1Ribbon.C1StatusBar)().Single()
-            MyBar.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+            ' Its status bar is hidden: Enter accepts.
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyDialog, {New KeyEventArgs(Keys.Enter)})
 
             Assert.True(MyDialog.DialogOk)
             Assert.Equal("[Date].[Year].&[2025]", MyDialog.CurrentValue)

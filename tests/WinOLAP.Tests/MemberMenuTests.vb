@@ -93,7 +93,7 @@ Public Class MemberMenuTests
             MyForm.Show()
             Click(MyTable, Item(RightClick(MyTable, 1, 0).Items, "Drill Through"))
 
-            ' The dialog lists the rows' members, all checked: 2024 and Q2 2023 are unchecked, then OK.
+            ' The dialog lists the rows' members, all checked: 2024 and Q2 2023 are unchecked (selected, Space), then OK.
             Dim MyCaptions As New List(Of String)
             Dim MyTimer As New Timer() With {.Interval = 50}
             AddHandler MyTimer.Tick, Sub()
@@ -103,7 +103,7 @@ Public Class MemberMenuTests
                                          Dim MyTree As TreeView = CType(MyDialog.GetType().GetProperty("tvRowMembers", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyDialog), TreeView)
                                          For Each MyNode As TreeNode In MyTree.Nodes(0).Nodes
                                              MyCaptions.Add(MyNode.Text & If(MyNode.Checked, "+", "-"))
-                                             If MyNode.Text = "2024" OrElse MyNode.Text = "Q2 2023" Then MyNode.Checked = False
+                                             If MyNode.Text = "2024" OrElse MyNode.Text = "Q2 2023" Then MyTree.SelectedNode = MyNode : GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyTree, {New KeyEventArgs(Keys.Space)})
                                          Next
                                          CType(MyDialog.GetType().GetProperty("ButtonOK", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyDialog), C1.Win.C1Ribbon.RibbonButton).PerformClick()
                                      End Sub

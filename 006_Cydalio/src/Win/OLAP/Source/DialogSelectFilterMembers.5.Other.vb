@@ -6,7 +6,7 @@ Imports Cydalio.OlapParser
 Namespace Win.OLAP.Source
 Partial Public Class DialogSelectFilterMembers
 
-' Moved out of DialogSelectFilterMembers.5.vb: handlers nothing wires and the helpers only they call, written for another designer of the dialog (TreeViewMembers as a member, btnApply, chkExclude, tvTree, FilterMdx) and another OLAP
+' Moved out of DialogSelectFilterMembers.5.vb: handlers nothing wires and the helpers only they call, written for another designer of the dialog (TreeViewMembers as a member, chkExclude, tvTree, FilterMdx) and another OLAP
 ' model (Level.Members/Cardinality, Member.Children/ChildrenCount/Connection, FilterOptionEnum.IsChildOf/DoesEqual/BeginsWith..., DialogSearchMembersComplex.IsFilterSet); DialogSelectFilterMembers.Gaps.vb
 ' expands the tree plainly.
 
@@ -38,24 +38,6 @@ Partial Public Class DialogSelectFilterMembers
                 End If
             End If
         Next
-    End Sub
-
-    Private Sub UpdateButtonStatus()
-        Dim Mval As Boolean = mvarFirstPass
-        ' While mvarFirstPass is set, the button state is left as it is.
-        If Mval Then
-            Exit Sub
-        End If
-        ' Start disabled so an empty tree or empty MDX leaves Apply off.
-        mvarIsNodeChecked = False
-        Me.btnApply.Enabled = mvarIsNodeChecked
-        Mval = Me.tvAvailableMembers.GetNodeCount(False) > 0
-        If Mval Then
-            mvarMdx = String.Empty
-            PrepareMemberMdx(Me.tvAvailableMembers.Nodes)
-            mvarIsNodeChecked = Not String.IsNullOrEmpty(mvarMdx)
-        End If
-        Me.btnApply.Enabled = mvarIsNodeChecked
     End Sub
 
     Private Sub tvAvailableMembers_BeforeExpand(MySender As Object, e As System.Windows.Forms.TreeViewCancelEventArgs)
@@ -95,24 +77,6 @@ Partial Public Class DialogSelectFilterMembers
             End If
         End If
 
-    End Sub
-
-    Private Sub tvAvailableMembers_NodeMouseClick(MySender As Object, e As TreeNodeMouseClickEventArgs)
-        Dim Mval As Boolean = mvarIsMultiSelection
-        ' In multi-selection mode the button follows the checked nodes (AfterCheck), not clicks.
-        If Mval Then
-            Exit Sub
-        End If
-        Me.btnApply.Enabled = False
-        mvarSelectedNode = Nothing
-        Me.tvAvailableMembers.SelectedNode = e.Node
-        mvarSelectedNode = e.Node
-        Me.btnApply.Enabled = (Not (mvarSelectedNode Is Nothing)) AndAlso (Not (mvarSelectedNode.Tag Is Nothing))
-    End Sub
-
-' Moved out of DialogSelectFilterMembers.5.vb: the check handler nothing wires, which calls the moved UpdateButtonStatus.
-    Private Sub tvAvailableMembers_AfterCheck(MySender As Object, e As TreeViewEventArgs)
-        UpdateButtonStatus()
     End Sub
 
 End Class
