@@ -71,39 +71,4 @@ Partial Public Class FormChangeDataSource
         Me.RoundedButtonCreateFile.Enabled = mvarNodeSelected AndAlso CanOK
     End Sub
 
-    Private Sub SolutionSource_AfterExpand(ByVal sender As Object, ByVal e As TreeViewEventArgs)
-        Dim MyTreeNode As TreeNode
-
-        MyTreeNode = e.Node
-
-        If MyTreeNode Is Nothing Then
-            '** Ignore **
-        ElseIf MyTreeNode.GetNodeCount(False) = 1 AndAlso String.Equals(MyTreeNode.Nodes(0).Text, "_node_Dummy_") Then
-            MyTreeNode.Collapse()
-        End If
-    End Sub
-
-    Private Sub SolutionSource_BeforeExpand(ByVal sender As Object, ByVal e As TreeViewCancelEventArgs)
-        Dim MyTreeNode As TreeNode
-
-        MyTreeNode = e.Node
-
-        If MyTreeNode Is Nothing Then
-            Exit Sub
-        End If
-
-        ' A lone "_node_Dummy_" child marks a branch whose children are not loaded yet; it is
-        ' removed and the node is recorded in tvExpandEvents so the real children can be
-        ' filled in.
-        If MyTreeNode.GetNodeCount(False) <> 1 Or MyTreeNode.Nodes(0).Text <> "_node_Dummy_" Then
-            '** Ignore **
-        Else
-            MyTreeNode.Nodes.Clear()
-            tvExpandEvents = e.Node
-            ' Ancestors are unticked because the newly loaded children start out unticked.
-            Call UnCheckParentNodes(e.Node)
-        End If
-
-    End Sub
-
 End Class

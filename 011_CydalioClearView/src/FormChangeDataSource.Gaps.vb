@@ -13,6 +13,8 @@ Partial Public Class FormChangeDataSource
         mvarCaller = MyCaller
         mvarSolution = MySolution
         AddHandler Me.HsTreeView.TreeView.AfterCheck, AddressOf tvLocation_AfterCheck
+        AddHandler Me.HsTreeView.TreeView.BeforeExpand, AddressOf SolutionSource_BeforeExpand
+        AddHandler Me.HsTreeView.TreeView.AfterExpand, AddressOf SolutionSource_AfterExpand
         mvarFirstPass = False
         EnableControls()
     End Sub

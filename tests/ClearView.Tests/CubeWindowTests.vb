@@ -254,4 +254,50 @@ Public Class CubeRegistrationTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A data source's Change Data Source: with a second source picked to replace it, Scan lists the saved report's panel
+    ''' on it ticked, and Accept rewrites the report onto the second source, which the report read again from its folder runs on.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangeDataSourceMovesASavedReportOntoTheSecondSource()
+        Dim MyPath As String = Nothing
+        Try
+            DesignSamplePivot()
+            Dim MyCells As String() = Cells()
+            Dim MyReports As SolutionFolder = PersonalSolution().Reports
+            MyPath = IO.Path.Combine(MyReports.DisplayLocation, mvarSourceName & ".Cydalio")
+            mvarWindow.CurrentDocument.Save(MyReports.GetQueryFile(MyPath))
+            CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
+            Dim MyAdd As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
+            WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyAdd.PerformClick, Sub(d) Assert.True(ConnectCube(d, "SampleCube.xml", mvarSourceName & " 2")))
+
+            Dim MyChange As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) n.Text = mvarSourceName AndAlso TypeOf n.Tag Is DataSource), "Tools", "Change Data Source")
+            Dim MyTicked As Boolean = False
+            WithDialog(Of FormChangeDataSource)(AddressOf MyChange.PerformClick,
+                Sub(d)
+                    WhenShown(Of Cydalio.Win.Connection.DialogSelectDataSource)(
+                        Sub(p)
+                            Dim MyList As ListView = CType(Member(p, "lvSelectDataSource"), ListView)
+                            Dim MyBounds As Drawing.Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = mvarSourceName & " 2").Bounds
+                            Raise(MyList, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 3, MyBounds.Y + 3, 0))
+                            CType(Member(p, "ButtonOK"), RibbonButton).PerformClick()
+                        End Sub)
+                    CType(DialogItem(d, "ButtonReplaceConnection"), InputButton).PerformClick()
+                    CType(DialogItem(d, "ButtonScan"), InputButton).PerformClick()
+                    Dim MyFile As TreeNode = FindNode(CType(Member(d, "HsTreeView"), HostTreeView).TreeView.Nodes, Function(n) n.Text = mvarSourceName)
+                    MyTicked = MyFile.Nodes.Cast(Of TreeNode)().Any(Function(n) n.Checked AndAlso TypeOf n.Tag Is ReportPanelType)
+                    StatusButton(d, "ButtonOK").PerformClick()
+                End Sub)
+            Assert.True(MyTicked)
+
+            CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MyReports.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Cast(Of SolutionFile)().Single(Function(f) f.Name = mvarSourceName))
+            Wait()
+            Assert.Equal(mvarSourceName & " 2", mvarWindow.PivotTable.QueryDataSource.DisplayName)
+            Assert.Equal(MyCells, Cells())
+        Finally
+            If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
+            Unregister()
+        End Try
+    End Sub
+
 End Class
