@@ -409,7 +409,12 @@ Public Class SolutionFolder
 
         If Not String.IsNullOrEmpty(MyFileName) Then
 
-            myFile = SolutionFile.CreateInstance(Me, MyFileName)
+            ' A file already written there (a repository report's XML) is read as it stands.
+            If IO.File.Exists(MyFileName) Then
+                myFile = New SolutionFile(Me, New FileInfo(MyFileName))
+            Else
+                myFile = SolutionFile.CreateInstance(Me, MyFileName)
+            End If
 
         End If
 

@@ -100,7 +100,7 @@ Partial Public Class RepositorySource
         ' If the only child is still the placeholder after expanding, the load produced
         ' nothing, so the node is collapsed again. The name must match the check in
         ' Me_BeforeExpand.
-        Dim IsDummy As Boolean = (e.Node.GetNodeCount(False) = 1 AndAlso e.Node.Nodes(0).Name.Equals("_node_Dummy_"))
+        Dim IsDummy As Boolean = (e.Node.GetNodeCount(False) = 1 AndAlso e.Node.Nodes(0).Text.Equals("_node_Dummy_"))
         If Not IsDummy Then
             Exit Sub
         End If
@@ -116,7 +116,7 @@ Partial Public Class RepositorySource
 
         ' Only a node whose single child is the placeholder gets loaded, so each node loads
         ' once. After that its children differ and later expansions return here.
-        Dim IsNotDummy As Boolean = (e.Node.GetNodeCount(False) <> 1 OrElse e.Node.Nodes(0).Name <> "_node_Dummy_")
+        Dim IsNotDummy As Boolean = (e.Node.GetNodeCount(False) <> 1 OrElse e.Node.Nodes(0).Text <> "_node_Dummy_")
         If IsNotDummy Then
             Exit Sub
         End If

@@ -10,9 +10,17 @@ Imports Xunit
 ''' the administration window's user groups and users. Each modal dialog is filled and accepted once it shows.
 ''' </summary>
 Public Class RepositoryTests
-    Inherits SampleWindowTests
+    Inherits CubeWindowTests
 
     Private ReadOnly mvarName As String = Guid.NewGuid.ToString("N").Substring(0, 8)
+
+    ' The repositories earlier tests registered (the same database under other names) are unregistered from the
+    ' explorer first: expanded while a new subgroup's parent is looked up by name, they would hold its groups too.
+    Public Sub New()
+        For Each MyNode As TreeNode In Explorer.Nodes.Cast(Of TreeNode).ToList()
+            MenuClick(MyNode, "UnRegister")
+        Next
+    End Sub
 
     ' Runs MyAction on the first shown form whose type name holds MyTypeName, from the dialog's own message loop.
     Friend Shared Sub OnDialog(ByVal MyTypeName As String, ByVal MyAction As Action(Of Form))
@@ -27,11 +35,11 @@ Public Class RepositoryTests
         MyTimer.Start()
     End Sub
 
-    Private Shared Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
+    Private Shared Shadows Function Member(ByVal MyObject As Object, ByVal MyName As String) As Object
         Return SqlServerTests.Member(MyObject, MyName)
     End Function
 
-    Private ReadOnly Property Explorer As TreeView
+    Private Shadows ReadOnly Property Explorer As TreeView
         Get
             Return CType(Member(mvarWindow, "RepositoriesSource"), TreeView)
         End Get
@@ -122,7 +130,7 @@ Public Class RepositoryTests
     End Sub
 
     <Fact>
-    Public Sub AReportGroupIsMadeRenamedAndDeletedFromTheExplorer()
+    Public Sub AReportGroupIsMadeRenamedExpandedAndDeletedFromTheExplorer()
         Dim MyServer As TreeNode = Connect("PowerPanels1")
         NewGroup(MyServer, "Sales " & mvarName)
         Dim MyGroup As TreeNode = Find("Sales " & mvarName)
@@ -130,6 +138,14 @@ Public Class RepositoryTests
         NewGroup(MyGroup, "Monthly " & mvarName)
         Dim MyChild As TreeNode = Find("Monthly " & mvarName)
         Assert.Same(MyGroup, MyChild.Parent)
+
+        ' Disconnected, the repository's branch is loaded again as it is expanded (connecting first), and a group's as it is.
+        MenuClick(MyServer, "Disconnect")
+        MyServer.Expand()
+        MyGroup = Find("Sales " & mvarName)
+        MyGroup.Expand()
+        MyChild = Find("Monthly " & mvarName)
+        Assert.Equal({MyChild}, MyGroup.Nodes.Cast(Of TreeNode).ToArray())
 
         MenuClick(MyChild, "Rename")
         Explorer.GetType.GetMethod("Me_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Explorer,
@@ -146,40 +162,49 @@ Public Class RepositoryTests
     End Sub
 
     <Fact>
-    Public Sub APublishedReportOpensAgainFromTheExplorerAndIsSharedWithAUserGroup()
-        Dim MyServer As TreeNode = Connect("PowerPanels1")
-        NewGroup(MyServer, "Published " & mvarName)
-        Member(mvarWindow, "RSBNewDashboard").PerformClick()
-        OnDialog("FormRepositoryReport", Sub(f)
-                                              Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
-                                              OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Published " & mvarName))
-                                              f.BeginInvoke(Sub()
-                                                                Member(f, "btnSelectParent").PerformClick()
-                                                                Member(f, "ButtonOK").PerformClick()
-                                                            End Sub)
-                                          End Sub)
-        Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
-        Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
-        Assert.Contains("<", CType(MyReport.Tag, Report).Command)
-        Assert.Single(MyReport.Parent.Nodes.Cast(Of TreeNode), Function(n) n.Text = MyReport.Text)
+    Public Sub APublishedReportOpensAgainFromTheExplorerWithItsPivotAndIsSharedWithAUserGroup()
+        Try
+            Dim MyServer As TreeNode = Connect("PowerPanels1")
+            NewGroup(MyServer, "Published " & mvarName)
+            DesignSamplePivot()
+            Dim MyCells As String() = Cells()
+            OnDialog("FormRepositoryReport", Sub(f)
+                                                  Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
+                                                  OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Published " & mvarName))
+                                                  f.BeginInvoke(Sub()
+                                                                    Member(f, "btnSelectParent").PerformClick()
+                                                                    Member(f, "ButtonOK").PerformClick()
+                                                                End Sub)
+                                              End Sub)
+            Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
+            Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
+            Assert.Contains("<", CType(MyReport.Tag, Report).Command)
+            Assert.Single(MyReport.Parent.Nodes.Cast(Of TreeNode), Function(n) n.Text = MyReport.Text)
 
-        MenuClick(MyReport, "Execute")
-        Wait()
-        Assert.StartsWith("Repository " & mvarName, CType(mvarWindow.CurrentDocument, Control).Text)
+            Member(mvarWindow, "RBCloseAllDocuments").PerformClick()
+            Application.DoEvents()
+            Assert.Null(mvarWindow.CurrentDocument)
+            MenuClick(MyReport, "Execute")
+            Wait()
+            Assert.StartsWith("Repository " & mvarName, CType(mvarWindow.CurrentDocument, Control).Text)
+            Assert.Equal(MyCells, Cells())
 
-        Dim MyServerObject As Global.PowerPanels.DBServers.CPServer = CType(MyServer.Tag, PowerPanelsRepository).Server
-        Dim MyAdministrators As List(Of String) = Nothing
-        Dim MyShares As Long = CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0))
-        OnDialog("FormSelectRepositoryUserOrUserGroup", Sub(f)
-                                                             Dim MyTree As TreeView = CType(Member(f, "tvDataSources"), TreeView)
-                                                             MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Expand()
-                                                             MyAdministrators = MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()
-                                                             MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Users").Checked = True
-                                                             Member(f, "ButtonOK").PerformClick()
-                                                         End Sub)
-        MenuClick(MyReport, "Share with")
-        Assert.Contains("admin", MyAdministrators)
-        Assert.Equal(MyShares + 1, CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0)))
+            Dim MyServerObject As Global.PowerPanels.DBServers.CPServer = CType(MyServer.Tag, PowerPanelsRepository).Server
+            Dim MyAdministrators As List(Of String) = Nothing
+            Dim MyShares As Long = CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0))
+            OnDialog("FormSelectRepositoryUserOrUserGroup", Sub(f)
+                                                                 Dim MyTree As TreeView = CType(Member(f, "tvDataSources"), TreeView)
+                                                                 MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Expand()
+                                                                 MyAdministrators = MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Administrators").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList()
+                                                                 MyTree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Users").Checked = True
+                                                                 Member(f, "ButtonOK").PerformClick()
+                                                             End Sub)
+            MenuClick(MyReport, "Share with")
+            Assert.Contains("admin", MyAdministrators)
+            Assert.Equal(MyShares + 1, CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0)))
+        Finally
+            Unregister()
+        End Try
     End Sub
 
     <Fact>
