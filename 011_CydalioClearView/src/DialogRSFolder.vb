@@ -94,6 +94,7 @@ Public Class DialogRSFolder
     ''' <param name="MySender"></param>
     ''' <param name="e"></param>
     Protected Sub OnButtonOkClick(ByVal MySender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
+        If Not CheckItemName() Then Exit Sub
         mvarDialogOk = True
         Hide()
     End Sub

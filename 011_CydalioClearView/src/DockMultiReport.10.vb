@@ -51,7 +51,7 @@ Partial Public Class DockMultiReport
                 Next
                 If MyServer Is Nothing Then Exit Sub
                 If Not MyServer.IsConnected Then MyServer.Connect(Nothing, Nothing)
-                MyServer.CreateReport(MyDialog.ItemName.Trim, If(String.IsNullOrEmpty(MyDialog.ItemLocation), "/", MyDialog.ItemLocation), False, ReportDefinition(MyTables), Nothing)
+                MyServer.CreateReport(MyDialog.ItemName.Trim, If(String.IsNullOrEmpty(MyDialog.ItemLocation), "/", MyDialog.ItemLocation), MyDialog.ChkOverwrite.Checked, ReportDefinition(MyTables), Nothing)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Cydalio.Common.Constants.Files.APPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -51,9 +51,10 @@ Partial Public Class DockMultiReport
 
                                 SinglePanelViewerSource = DirectCast(aSmartPanel.Controls.Item(0), ReportViewerSource)
 
-                                ' A viewer with an empty server URL never matches. The comparison
-                                ' is ordinal and case-sensitive, and MyServer must not be Nothing.
-                                If Not String.IsNullOrEmpty(SinglePanelViewerSource.ServerUrl) AndAlso String.Equals(MyServer.Url, SinglePanelViewerSource.ServerUrl) Then
+                                ' A viewer with an empty server URL never matches. The server's endpoint
+                                ' URL is compared as the viewer takes it (without /ReportService2005.asmx,
+                                ' in Uri form), and MyServer must not be Nothing.
+                                If Not String.IsNullOrEmpty(SinglePanelViewerSource.ServerUrl) AndAlso String.Equals(New System.Uri(Replace(MyServer.Url, "/ReportService2005.asmx", "")).AbsoluteUri, SinglePanelViewerSource.ServerUrl) Then
                                     Sheet.ClearPanel(aSmartPanel)
                                     If aSmartPanel.Controls.Count = 0 Then
                                         Found = True

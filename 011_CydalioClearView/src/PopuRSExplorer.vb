@@ -150,11 +150,11 @@ Public Class PopuRSExplorer
       ' node lists it too.
       Select Case True
         Case mvarSelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.ReportServer)
-          If Not CType(mvarSelectedNode.Tag, ReportServer).CatalogItems.Contains(mvarCatalogItem) Then
+          If Not CType(mvarSelectedNode.Tag, ReportServer).CatalogItems.Cast(Of CatalogItem).Any(Function(MyItem) MyItem.Name = mvarCatalogItem.Name) Then
             CType(mvarSelectedNode.Tag, ReportServer).CatalogItems.Add(mvarCatalogItem)
           End If
         Case mvarSelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Folder)
-          If Not CType(mvarSelectedNode.Tag, Folder).CatalogItems.Contains(mvarCatalogItem) Then
+          If Not CType(mvarSelectedNode.Tag, Folder).CatalogItems.Cast(Of CatalogItem).Any(Function(MyItem) MyItem.Name = mvarCatalogItem.Name) Then
             CType(mvarSelectedNode.Tag, Folder).CatalogItems.Add(mvarCatalogItem)
           End If
       End Select
@@ -428,7 +428,7 @@ Public Class PopuRSExplorer
 
     ' If loading left only the placeholder, as after a failed connection, collapse the node
     ' again. The next expand then retries the load.
-    If mvarNode.GetNodeCount(False) = 1 And mvarNode.Nodes.Item(0).Text = DUMMY_NODE_CAPTION Then
+    If mvarNode.GetNodeCount(False) = 1 AndAlso mvarNode.Nodes.Item(0).Text = DUMMY_NODE_CAPTION Then
       mvarNode.Collapse()
     End If
 

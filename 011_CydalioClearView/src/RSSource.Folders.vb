@@ -34,8 +34,7 @@ Partial Public Class RSSource
                MyItems = MyServer.CatalogItems
 
             Case MyParentNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Folder)
-               ' Listed by the folder's path on its server: Folder.CatalogItems reads that path through its
-               ' obfuscated member a, which the server's listing does not set.
+               ' Listed by the folder's path on its server.
                MyFolder = CType(MyParentNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder)
                MyItems = MyFolder.Server.GetCatalogItemsByPath(MyFolder.CatalogItem.Path)
          End Select

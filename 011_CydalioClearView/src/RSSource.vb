@@ -493,9 +493,9 @@ Partial Public Class RSSource
       'Tell the main Client to disconnect from the server
       CType(Me.Caller, IReportingServices).Disconnect(CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer))
 
-      ' Child nodes are removed without adding a placeholder, so BeforeExpand will not reload
-      ' this branch on a later expand.
-      Me.SelectedNode.Nodes.Clear()
+      ' Child nodes are removed, once the server was disconnected, without adding a placeholder,
+      ' so BeforeExpand will not reload this branch on a later expand.
+      If Not CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer).IsConnected Then Me.SelectedNode.Nodes.Clear()
 
    End Sub
 
@@ -620,17 +620,17 @@ Partial Public Class RSSource
          MyResult = MySubFolder Is Nothing
          If MyResult Then Exit Sub
 
-         ' The new folder goes into the parent's cached CatalogItems only if it is not already
-         ' there, so a lookup that returns an item already held does not create a duplicate.
+         ' The new folder goes into the parent's cached CatalogItems only if no item of its name is
+         ' there (a first read of them lists it already), so the lookup's new item is no duplicate.
          Select Case True
             Case Me.SelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.ReportServer)
-               MyCheck = Not CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer).CatalogItems.Contains(MySubFolder)
+               MyCheck = Not CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer).CatalogItems.Cast(Of Cydalio.ReportingServices.ObjectModel.CatalogItem).Any(Function(MyItem) MyItem.Name = MySubFolder.Name)
                If MyCheck Then
                   CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer).CatalogItems.Add(MySubFolder)
                End If
 
             Case Me.SelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Folder)
-               MyResult = Not CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder).CatalogItems.Contains(MySubFolder)
+               MyResult = Not CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder).CatalogItems.Cast(Of Cydalio.ReportingServices.ObjectModel.CatalogItem).Any(Function(MyItem) MyItem.Name = MySubFolder.Name)
                If MyResult Then
                   CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder).CatalogItems.Add(MySubFolder)
                End If

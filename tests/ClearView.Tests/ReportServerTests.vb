@@ -13,8 +13,10 @@ Imports OM = Cydalio.ReportingServices.ObjectModel
 ''' <summary>
 ''' The Report Servers explorer of the main window over the report server stand-in (stubs/ReportServer), started on a free
 ''' port over a catalogue folder of the test's own: a server registers (an address that is no URI is refused with an
-''' error), connects and lists its catalogue, a folder is made and deleted, the window's pivot table is saved as an RDL
-''' report through Save As MS Report, and a report is viewed in a panel with the shared data source beside it. Each step right-clicks a node and clicks the
+''' error), connects and lists its catalogue, a folder is made and deleted (and one inside a folder, a name with a slash
+''' refused), the window's pivot table is saved as an RDL report through Save As MS Report into a subfolder over the report
+''' there, a report is viewed in a panel with the shared data source beside it, and Disconnect keeps or clears the server's
+''' branch and that panel as it is answered. Each step right-clicks a node and clicks the
 ''' explorer's menu item, answering the dialogs it opens as a user does.
 ''' </summary>
 Public Class ReportServerTests
@@ -157,10 +159,26 @@ Public Class ReportServerTests
         ClickMenu(Node(mvarServerName, "Scratch"), "MenuDelete", Sub(F) Answer(F, "Yes"))
         Assert.False(Directory.Exists(Path.Combine(mvarCatalog, "Scratch")))
         Assert.Null(Node(mvarServerName, "Scratch"))
+
+        ' In a folder: a name with a slash is refused with a warning and the dialog stays open for another.
+        ClickMenu(Node(mvarServerName, "Sales"), "MenuNewFolder", Sub(F)
+                                                                      SetText(F, "txtItemName", "Q4/Draft")
+                                                                      F.BeginInvoke(New Action(Sub() Press(F, "ButtonOK")))
+                                                                  End Sub,
+                                                                  Sub(F) Answer(F, "OK"),
+                                                                  Sub(F)
+                                                                      SetText(F, "txtItemName", "Regional")
+                                                                      Press(F, "ButtonOK")
+                                                                  End Sub)
+        Assert.False(Directory.Exists(Path.Combine(mvarCatalog, "Sales", "Q4")))
+        Assert.True(Directory.Exists(Path.Combine(mvarCatalog, "Sales", "Regional")))
+        Assert.IsType(Of OM.Folder)(Node(mvarServerName, "Sales", "Regional").Tag)
     End Sub
 
     <Fact>
-    Public Sub SaveAsMSReportWritesThePivotTableAsAnRdlReportInTheChosenFolder()
+    Public Sub SaveAsMSReportWritesThePivotTableAsAnRdlReportInTheChosenFolderOverTheReportThere()
+        Directory.CreateDirectory(Path.Combine(mvarCatalog, "Sales", "Regional"))
+        File.WriteAllText(Path.Combine(mvarCatalog, "Sales", "Regional", "Quantities.rdl"), "<Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2003/10/reportdefinition"" />")
         RegisterAndConnect()
         Dim MyMdx As String = "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Product].MEMBERS} ON ROWS FROM [Sales]"
         Dim MySource As DataSource = SampleSource()
@@ -169,12 +187,17 @@ Public Class ReportServerTests
         CType(mvarWindow.CurrentDocument, Control).Text = "Quantities"
 
         Dim MyQueue As New Queue(Of Action(Of Form))({
-            Sub(F) F.BeginInvoke(New Action(Sub() Press(F, "ButtonSelect"))),
+            Sub(F)
+                CType(Member(F, "ChkOverwrite"), C1.Win.C1InputPanel.InputCheckBox).Checked = True
+                F.BeginInvoke(New Action(Sub() Press(F, "ButtonSelect")))
+            End Sub,
             Sub(F)
                 Dim MyTree As TreeView = CType(Member(F, "TreeViewControl"), TreeView)
                 Dim MyServerNode As TreeNode = MyTree.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(N) N.Text = mvarServerName)
                 MyServerNode.Expand()
-                Dim MyBounds As Drawing.Rectangle = MyServerNode.Nodes.Cast(Of TreeNode).Single(Function(N) N.Text = "Sales").Bounds
+                Dim MySalesNode As TreeNode = MyServerNode.Nodes.Cast(Of TreeNode).Single(Function(N) N.Text = "Sales")
+                MySalesNode.Expand()
+                Dim MyBounds As Drawing.Rectangle = MySalesNode.Nodes.Cast(Of TreeNode).Single(Function(N) N.Text = "Regional").Bounds
                 F.GetType.GetMethod("OnTreeViewControlMouseDown", Flags).Invoke(F, New Object() {MyTree, New MouseEventArgs(MouseButtons.Left, 1, MyBounds.X + 2, MyBounds.Y + MyBounds.Height \ 2, 0)})
                 Press(F, "ButtonOK")
             End Sub})
@@ -189,6 +212,8 @@ Public Class ReportServerTests
                                          MyQueue.Dequeue()(MyForm)
                                      ElseIf MyQueue.Count = 0 AndAlso MyForm Is MyDialog Then
                                          Press(MyForm, "ButtonOK")
+                                     ElseIf MyForm.GetType.Name = "MessageBoxForm" Then
+                                         MyForm.Close()
                                      End If
                                  End Sub
         MyTimer.Start()
@@ -196,7 +221,7 @@ Public Class ReportServerTests
         MyTimer.Dispose()
 
         Dim MyRdl As New XmlDocument
-        MyRdl.Load(Path.Combine(mvarCatalog, "Sales", "Quantities.rdl"))
+        MyRdl.Load(Path.Combine(mvarCatalog, "Sales", "Regional", "Quantities.rdl"))
         Dim MyNames As New XmlNamespaceManager(MyRdl.NameTable)
         MyNames.AddNamespace("r", "http://schemas.microsoft.com/sqlserver/reporting/2003/10/reportdefinition")
         Assert.Equal("Report", MyRdl.DocumentElement.LocalName)
@@ -208,14 +233,19 @@ Public Class ReportServerTests
         Assert.Equal("DataSet1", CType(CType(MyReport, Cydalio.ReportingServices.ReportDefinition2000.Report).Body.ReportItems(0), Cydalio.ReportingServices.ReportDefinition2000.TableType).DataSetName)
     End Sub
 
-    <Fact>
-    Public Sub ViewShowsTheReportOfTheServerInAPanelWithItsSharedDataSource()
+    ''' <summary>The report Sales/Totals on the catalogue, over the shared data source Cube beside it.</summary>
+    Private Sub WriteTotalsReport()
         File.WriteAllText(Path.Combine(mvarCatalog, "Sales", "Cube.rds"),
             "<RptDataSource Name=""Cube""><ConnectionProperties><Extension>OLEDB-MD</Extension><ConnectString>Data Source=SampleCube.xml</ConnectString></ConnectionProperties></RptDataSource>")
         File.WriteAllText(Path.Combine(mvarCatalog, "Sales", "Totals.rdl"),
             "<Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2003/10/reportdefinition""><DataSources><DataSource Name=""Cube"">" &
             "<DataSourceReference>Cube</DataSourceReference></DataSource></DataSources><DataSets><DataSet Name=""Totals""><Fields><Field Name=""Quantity""><DataField>[Measures].[Quantity]</DataField></Field></Fields>" &
             "<Query><DataSourceName>Cube</DataSourceName><CommandText>SELECT FROM [Sales]</CommandText></Query></DataSet></DataSets><Body><Height>1in</Height></Body><Width>1in</Width></Report>")
+    End Sub
+
+    <Fact>
+    Public Sub ViewShowsTheReportOfTheServerInAPanelWithItsSharedDataSource()
+        WriteTotalsReport()
         RegisterAndConnect()
         Node(mvarServerName, "Sales").Expand()
 
@@ -229,6 +259,24 @@ Public Class ReportServerTests
         Dim MyReport As OM.Report = CType(MyViewer.Tag, OM.Report)
         Assert.Equal("Data Source=SampleCube.xml", MyReport.ReportDataSources(0).ConnectionString)
         Assert.Equal("Totals", MyReport.ReportDataSets(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub DisconnectAnsweredNoKeepsTheServersBranchAndAnsweredYesClearsThePanelOfItsReport()
+        WriteTotalsReport()
+        RegisterAndConnect()
+        Node(mvarServerName, "Sales").Expand()
+        ClickMenu(Node(mvarServerName, "Sales", "Totals"), "MenuViewReport")
+        Wait()
+        Dim MyDocument As Control = CType(mvarWindow.CurrentDocument, Control)
+
+        ClickMenu(Node(mvarServerName), "MenuDisconnect", Sub(F) Answer(F, "No"))
+        Assert.NotNull(Node(mvarServerName, "Sales", "Totals"))
+        Assert.Single(FindAll(Of Cydalio.Win.OLAP.Source.ReportViewerSource)(MyDocument))
+
+        ClickMenu(Node(mvarServerName), "MenuDisconnect", Sub(F) Answer(F, "Yes"))
+        Assert.Empty(Node(mvarServerName).Nodes)
+        Assert.Empty(FindAll(Of Cydalio.Win.OLAP.Source.ReportViewerSource)(MyDocument))
     End Sub
 
 End Class

@@ -36,9 +36,16 @@ Namespace ObjectModel
         End Property
         ''' <summary>
         ''' An obfuscated name that Folder sets to each child's service item and reads its own path
-        ''' from; declared as those callers need it, apart from ServiceItem.
+        ''' from: the wrapped ServiceItem.
         ''' </summary>
         Friend Property a() As ReportingServices2005.CatalogItem
+            Get
+                Return mvarCatalogItem
+            End Get
+            Set(ByVal value As ReportingServices2005.CatalogItem)
+                mvarCatalogItem = value
+            End Set
+        End Property
         Public ReadOnly Property ServerUrl() As String
             Get
                 ' Needs Server set first, or this throws NullReferenceException.
