@@ -409,12 +409,16 @@ Public Class SolutionFolder
 
         If Not String.IsNullOrEmpty(MyFileName) Then
 
+            ' The folder's files are read before a new one is written, and the file joins them, so the
+            ' explorer's node, the folder's scans and the saved document hold one file.
+            Dim myFiles As SolutionFiles = Me.SolutionFiles
             ' A file already written there (a repository report's XML) is read as it stands.
             If IO.File.Exists(MyFileName) Then
                 myFile = New SolutionFile(Me, New FileInfo(MyFileName))
             Else
                 myFile = SolutionFile.CreateInstance(Me, MyFileName)
             End If
+            If myFile.IsValid Then myFiles.Add(myFile)
 
         End If
 

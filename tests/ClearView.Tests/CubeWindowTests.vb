@@ -255,8 +255,9 @@ Public Class CubeRegistrationTests
     End Sub
 
     ''' <summary>
-    ''' A data source's Change Data Source: with a second source picked to replace it, Scan lists the saved report's panel
-    ''' on it ticked, and Accept rewrites the report onto the second source, which the report read again from its folder runs on.
+    ''' A data source's Change Data Source: with a second source picked to replace it, Scan lists the panel of the report
+    ''' saved in this session on it ticked, and Accept rewrites the report onto the second source, which the report executed
+    ''' from the explorer runs on.
     ''' </summary>
     <Fact>
     Public Sub ChangeDataSourceMovesASavedReportOntoTheSecondSource()
@@ -264,9 +265,16 @@ Public Class CubeRegistrationTests
         Try
             DesignSamplePivot()
             Dim MyCells As String() = Cells()
-            Dim MyReports As SolutionFolder = PersonalSolution().Reports
-            MyPath = IO.Path.Combine(MyReports.DisplayLocation, mvarSourceName & ".Cydalio")
-            mvarWindow.CurrentDocument.Save(MyReports.GetQueryFile(MyPath))
+            WithDialog(Of DialogSave)(AddressOf CType(Member(mvarWindow, "RBSave"), RibbonButton).PerformClick,
+                Sub(d)
+                    Member(d, "txtName").Text = mvarSourceName
+                    Dim MySolution As TreeNode = FindNode(d.tvLocation.Nodes, Function(n) n.Tag Is PersonalSolution())
+                    MySolution.Expand()
+                    Raise(d.tvLocation, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MySolution.Nodes.Cast(Of TreeNode)().First(Function(n) TypeOf n.Tag Is SolutionFolder), MouseButtons.Left, 1, 2, 2))
+                    Member(d, "ButtonOK").PerformClick()
+                End Sub)
+            Dim MyReport As Func(Of TreeNode) = Function() FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is SolutionFile AndAlso n.Text = mvarSourceName)
+            MyPath = CType(MyReport().Tag, SolutionFile).FullName
             CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
             Dim MyAdd As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
             WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyAdd.PerformClick, Sub(d) Assert.True(ConnectCube(d, "SampleCube.xml", mvarSourceName & " 2")))
@@ -290,7 +298,7 @@ Public Class CubeRegistrationTests
                 End Sub)
             Assert.True(MyTicked)
 
-            CType(mvarWindow, IExecuteDocuments).Execute(New SolutionFolder(MyReports.Solution, Nothing, MyReports.DisplayLocation).SolutionFiles.Cast(Of SolutionFile)().Single(Function(f) f.Name = mvarSourceName))
+            ExplorerMenu(MyReport(), "Execute").PerformClick()
             Wait()
             Assert.Equal(mvarSourceName & " 2", mvarWindow.PivotTable.QueryDataSource.DisplayName)
             Assert.Equal(MyCells, Cells())
