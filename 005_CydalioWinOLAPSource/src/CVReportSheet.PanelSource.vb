@@ -7,7 +7,7 @@ Imports Cydalio.Win.Controls
 ''' pivot data or a report file's panel holding an MDX query (a pivot table), SAData or a report file's panel holding a
 ''' segmentation query (a segmentation), RSData or a report file's panel holding a
 ''' rank query (a rank trend table), SQLData, DAXData or a report file's panel holding a SQL or DAX
-''' query (a SQL or DAX table), a report server's report (a report viewer), a URL action (a web browser on its address) or, for a KPI viewer panel, its data source (the cube's KPIs). Each panel gets that query, made by the factory the Insert members
+''' query (a SQL or DAX table), a report server's report or a report file's report viewer panel (a report viewer), a report file's web browser panel, a URL action (a web browser on its address) or, for a KPI viewer panel, its data source (the cube's KPIs). Each panel gets that query, made by the factory the Insert members
 ''' use, and runs it. The first commit's AddPanelSources/AddPanelSource (CVReportSheet.4/.5)
 ''' did this work over another object model and are left out.
 ''' </summary>
@@ -55,6 +55,10 @@ Partial Public MustInherit Class CVReportSheet
                 MyControl = SQLTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, SqlQuery))
             Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is DAXQuery
                 MyControl = AdomdDAXTable.CreateInstance(CType(CType(MyData, ReportPanel).Tag, DAXQuery))
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is Cydalio.Solutions.WebBrowser
+                MyControl = New WebBrowserSource() With {.Tag = CType(MyData, ReportPanel).Tag}
+            Case TypeOf MyData Is ReportPanel AndAlso TypeOf CType(MyData, ReportPanel).Tag Is Cydalio.Solutions.ReportViewer
+                MyControl = New ReportViewerSource() With {.Tag = CType(MyData, ReportPanel).Tag}
             Case TypeOf MyData Is SQLData
                 Dim MySQLData As SQLData = CType(MyData, SQLData)
                 If MySQLData.DataSource IsNot Nothing Then MyDataSource = MySQLData.DataSource

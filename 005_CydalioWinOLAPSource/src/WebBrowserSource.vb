@@ -407,6 +407,16 @@ Public Class WebBrowserSource
 
         End Get
     End Property
+
+    ''' <summary>
+    ''' The address ExecuteQuery last navigated to, which SaveQuery writes (a browser with no engine, as under Mono, leaves
+    ''' Url empty).
+    ''' </summary>
+    Public ReadOnly Property NavigatedUrl() As String
+        Get
+            Return mvarURL
+        End Get
+    End Property
 #End Region
 
 #Region "Pivot Parameters"

@@ -12,7 +12,8 @@ Partial Public Class DockMultiReport
     ''' Writes the document's sheets, linked parameters, comments and cascading flag into MySource
     ''' (its XML is rebuilt and the file written), then each panel's query into the query of the
     ''' file's panel of the same ID (IQuery.SaveQuery: a rank trend table writes its rank analysis)
-    ''' and the file again; MySource becomes the document's file.
+    ''' and the file again; MySource becomes the document's file. Its sheets are read again from what was written (the
+    ''' panels it held were read before the queries were written into it: a web page panel kept no address).
     ''' </summary>
     Public Overrides Sub Save(ByRef MySource As Solutions.SolutionFile)
         If MySource Is Nothing Then Exit Sub
@@ -30,6 +31,7 @@ Partial Public Class DockMultiReport
             Next
         Next
         MySource.SaveDocument()
+        MySource.ReportSheets.Clear()
         mvarSolutionFile = MySource
     End Sub
 

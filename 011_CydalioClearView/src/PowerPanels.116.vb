@@ -265,6 +265,8 @@ Partial Public Class PowerPanels
         Me.InitializeRecentDocumentList()
 
         Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard)
+        Me.InitialiseNewDashboardButtons(Me.RSBNewDashboard1)
+        Me.InitialiseNewDashboardButtons(Me.RBNewSheetDashBoard)
         Me.PrepareLicenceMenus()
         Me.PrepareConditionalMenus()
         Me.PrepareSegAnalysisRibbonMenus()

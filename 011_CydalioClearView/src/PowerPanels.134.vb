@@ -306,9 +306,7 @@ Partial Public Class PowerPanels
 
             Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
-                ' Panel rename always targets the first panel of the sheet, not the current
-                ' panel.
-                lsOldName = roBCSysDoc.CurrentSheet.MainPanel.SmartPanelGroups(0).FirstPanel.CPHeaders(0).Text
+                lsOldName = roBCSysDoc.CurrentSheet.CurrentPanel.CPHeaders(0).Text
 
             Case MySender Is Me.RBRenameSheet
 
@@ -344,7 +342,7 @@ Partial Public Class PowerPanels
 
                     Case MySender Is Me.RBRenamePanel OrElse MySender Is Me.MenuRenamePanel
 
-                        roBCSysDoc.CurrentSheet.MainPanel.SmartPanelGroups(0).FirstPanel.CPHeaders(0).Text = lsNewName
+                        roBCSysDoc.CurrentSheet.CurrentPanel.CPHeaders(0).Text = lsNewName
 
                     Case MySender Is Me.RBRenameSheet
 

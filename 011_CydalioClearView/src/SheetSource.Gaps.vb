@@ -5,8 +5,9 @@ Partial Public Class SheetSource
     ''' <summary>
     ''' The sheet as it is now (New Window, Duplicate Sheet, Save): its name, type and direction, its groups in order and
     ''' their panels, each with its caption and the query its content runs: a pivot table's query builder or pivot data,
-    ''' a rank trend table's rank data, a SQL or DAX table's query, a segmentation's data; other content keeps the query
-    ''' its panel was made with, an empty panel none.
+    ''' a rank trend table's rank data, a SQL or DAX table's query, a segmentation's data, a web page's address (as a URL
+    ''' action), a report viewer's server and report path (as a report); other content keeps the query its panel was made
+    ''' with, an empty panel none.
     ''' </summary>
     Public Overrides Function GetReportSheet() As Cydalio.Solutions.ReportSheetType
         Dim MySheet As New Cydalio.Solutions.ReportSheetType(Me.Text, Me.ReportSheetType.Tag)
@@ -58,6 +59,14 @@ Partial Public Class SheetSource
             Case TypeOf MyContent Is Cydalio.BIAnalysis.Segmentation.SegmentationControl
                 Dim MySegmentation As Cydalio.BIAnalysis.Segmentation.SegmentationControl = CType(MyContent, Cydalio.BIAnalysis.Segmentation.SegmentationControl)
                 MyType = Cydalio.Solutions.QueryTypeEnum.SegmentationQuery : MyQuery = MySegmentation.SAData : MyDataSource = MySegmentation.QueryDataSource
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.Source.WebBrowserSource
+                MyType = Cydalio.Solutions.QueryTypeEnum.WebBrowser
+                MyQuery = New Cydalio.Connectors.Olap.Action() With {.Type = Cydalio.Connectors.Olap.ActionTypeEnum.URL, .Content = CType(MyContent, Cydalio.Win.OLAP.Source.WebBrowserSource).NavigatedUrl}
+            Case TypeOf MyContent Is Cydalio.Win.OLAP.Source.ReportViewerSource
+                Dim MyViewer As Cydalio.Win.OLAP.Source.ReportViewerSource = CType(MyContent, Cydalio.Win.OLAP.Source.ReportViewerSource)
+                Dim MyReport As New Cydalio.ReportingServices.ObjectModel.Report() With {.Server = New Cydalio.ReportingServices.ObjectModel.ReportServer(MyViewer.ServerUrl, MyViewer.ServerUrl)}
+                MyReport.ServiceItem.Path = MyViewer.Path
+                MyType = Cydalio.Solutions.QueryTypeEnum.ReportViewer : MyQuery = MyReport
         End Select
         Dim MyReportPanel As New Cydalio.Solutions.ReportPanelType(MyType, MyQuery, If(MyPanel.CPHeaders.Count > 0, MyPanel.CPHeaders(0).Text, MyPanel.Name), MyMode)
         MyReportPanel.DataSource = MyDataSource

@@ -62,4 +62,75 @@ Public Class DashboardTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RenamePanelRenamesThePickedPanel()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        ClickHeader(Panels()(1), MouseButtons.Left)
+        Dim MyOldName As String = Nothing
+        WithDialog(Of Cydalio.ClearView.DialogRename)(Sub() Click("RBRenamePanel"), Sub(d)
+                                                                                          MyOldName = DialogItem(d, "TextBoxOldName").Text
+                                                                                          DialogItem(d, "TextBoxNewName").Text = "Sales"
+                                                                                          StatusButton(d, "ButtonOK").PerformClick()
+                                                                                      End Sub)
+        Assert.Equal("Panel 2", MyOldName)
+        Assert.Equal({"Panel 1:", "Sales:", "Panel 3:"}, Contents(mvarWindow.CurrentSheet))
+    End Sub
+
+    <Fact>
+    Public Sub NewSheetDashBoardAddsTheLayoutPickedToTheDocument()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        Dim MyLayouts As C1.Win.C1Ribbon.RibbonSplitButton = CType(RibbonItem("RBNewSheetDashBoard"), C1.Win.C1Ribbon.RibbonSplitButton)
+        Assert.Equal({"1X1 (2 Panels)", "1X2 (3 Panels)", "2X1 (3 Panels)", "2X2 (4 Panels)", "2X3 (5 Panels)", "3X2 (5 Panels)", "3X3 (6 Panels)"}, MyLayouts.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Select(Function(i) i.Text))
+        MyLayouts.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "2X2 (4 Panels)").PerformClick()
+        Wait()
+        Assert.Equal(2, CType(mvarWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Count)
+        Assert.Equal({"Panel 1:", "Panel 2:", "Panel 3:", "Panel 4:"}, Contents(mvarWindow.CurrentSheet))
+    End Sub
+
+    ''' <summary>The web page and report panels of the current sheet: the page's address, the report's server and path.</summary>
+    Private Function WebAndReport() As String()
+        Dim MyPage As Cydalio.Win.OLAP.Source.WebBrowserSource = CType(Panels()(0).Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource)
+        Dim MyReport As Cydalio.Win.OLAP.Source.ReportViewerSource = CType(Panels()(1).Controls(0), Cydalio.Win.OLAP.Source.ReportViewerSource)
+        Return {MyPage.NavigatedUrl, MyReport.ServerUrl, MyReport.Path}
+    End Function
+
+    <Fact>
+    Public Sub WebPageAndReportPanelsAreKeptByDuplicateSheetAndByTheSavedReport()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        WithDialog(Of Cydalio.ClearView.DialogWebPageURL)(Sub() HeaderMenu(Panels()(0), "Web Page..."), Sub(d)
+                                                                                                            DialogItem(d, "txtName").Text = "http://localhost/catalog/page.html"
+                                                                                                            StatusButton(d, "ButtonOK").PerformClick()
+                                                                                                        End Sub)
+        WithDialog(Of Cydalio.ClearView.DialogReportPageURL)(Sub() HeaderMenu(Panels()(1), "Reporting Services Report..."), Sub(d)
+                                                                                                                DialogItem(d, "txtServerURL").Text = "http://localhost:8766/ReportServer"
+                                                                                                                DialogItem(d, "txtReportPath").Text = "/Sales/Totals"
+                                                                                                                StatusButton(d, "ButtonOK").PerformClick()
+                                                                                                            End Sub)
+        Dim MyKept As String() = {"http://localhost/catalog/page.html", "http://localhost:8766/ReportServer", "/Sales/Totals"}
+        Assert.Equal(MyKept, WebAndReport())
+        Click("RBDuplicateSheet")
+        Assert.Equal(MyKept, WebAndReport())
+
+        Dim MyName As String = "Web " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        WithDialog(Of Cydalio.ClearView.DialogSave)(Sub() Click("RBSave"), Sub(d)
+                                                                                DialogItem(d, "txtName").Text = MyName
+                                                                                Dim MyTree As TreeView = FindAll(Of TreeView)(d).Single()
+                                                                                Raise(MyTree, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(FindNode(MyTree.Nodes, Function(n) TypeOf n.Tag Is SolutionFolder), MouseButtons.Left, 1, 2, 2))
+                                                                                StatusButton(d, "ButtonOK").PerformClick()
+                                                                            End Sub)
+        Dim MyFile As SolutionFile = mvarWindow.CurrentDocument.SolutionFile
+        Try
+            Click("RBCloseActiveDocument")
+            ExplorerMenu(FindNode(Explorer().Nodes, Function(n) n.Tag Is MyFile), "Execute").PerformClick()
+            Wait()
+            Assert.Equal(MyName, CType(mvarWindow.CurrentDocument, Control).Text)
+            Assert.Equal(MyKept, WebAndReport())
+        Finally
+            IO.File.Delete(MyFile.FullName)
+        End Try
+    End Sub
+
 End Class

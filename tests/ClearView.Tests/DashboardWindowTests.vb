@@ -11,7 +11,7 @@ Imports Xunit
 ''' new dashboard into whose panels a pivot and a rank analysis are pasted.
 ''' </summary>
 Public MustInherit Class DashboardWindowTests
-    Inherits SampleWindowTests
+    Inherits CubeWindowTests
 
     ''' <summary>An item of the ribbon by its Name, in a group, a drop-down or a tool bar.</summary>
     Protected Function RibbonItem(ByVal MyName As String) As C1.Win.C1Ribbon.RibbonItem
@@ -38,11 +38,17 @@ Public MustInherit Class DashboardWindowTests
         Return mvarWindow.CurrentSheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().SelectMany(Function(v) v.SmartPanels.Cast(Of SmartPanel)()).ToList()
     End Function
 
-    ''' <summary>Right-clicks the panel's header and clicks the item of its menu by Name.</summary>
+    ''' <summary>Clicks the panel's header with that mouse button.</summary>
+    Protected Shared Sub ClickHeader(ByVal MyPanel As SmartPanel, ByVal MyButton As MouseButtons)
+        Dim MyHeader As CPHeader = MyPanel.CPHeaders(0)
+        GetType(CPHeaderControl).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyPanel, New Object() {New MouseEventArgs(MyButton, 1, MyHeader.DrawBounds.X + 5, MyHeader.DrawBounds.Y + 5, 0)})
+    End Sub
+
+    ''' <summary>Right-clicks the panel's header and clicks the item of its menu (or of a submenu) by Name or caption.</summary>
     Protected Sub HeaderMenu(ByVal MyPanel As SmartPanel, ByVal MyItemName As String)
         Dim MyHeader As CPHeader = MyPanel.CPHeaders(0)
-        GetType(CPHeaderControl).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyPanel, New Object() {New MouseEventArgs(MouseButtons.Right, 1, MyHeader.DrawBounds.X + 5, MyHeader.DrawBounds.Y + 5, 0)})
-        Dim MyItem As ToolStripMenuItem = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(m) m.Name = MyItemName)
+        ClickHeader(MyPanel, MouseButtons.Right)
+        Dim MyItem As ToolStripMenuItem = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().SelectMany(Function(m) {m}.Concat(m.DropDownItems.OfType(Of ToolStripMenuItem)())).Single(Function(m) m.Name = MyItemName OrElse m.Text = MyItemName)
         MyHeader.PopupMenu.Close()
         Assert.True(MyItem.Enabled)
         MyItem.PerformClick()
@@ -78,7 +84,7 @@ Public MustInherit Class DashboardWindowTests
         Assert.True(MyAnswered)
     End Sub
 
-    Protected Shared Function Cells(ByVal MyTable As Cydalio.Win.OLAP.PivotTable) As String()
+    Protected Overloads Shared Function Cells(ByVal MyTable As Cydalio.Win.OLAP.PivotTable) As String()
         Return Enumerable.Range(0, MyTable.Rows.Count).SelectMany(Function(r) Enumerable.Range(0, MyTable.Cols.Count).Select(Function(c) CStr(MyTable(r, c)))).ToArray()
     End Function
 
@@ -101,8 +107,7 @@ Public MustInherit Class DashboardWindowTests
         SelectDocument("Dashboard")
         HeaderMenu(Panels()(1), "MenuPastePanel")
         ' The third, empty panel is picked by a click on its header and removed.
-        Dim MyHeader As CPHeader = Panels()(2).CPHeaders(0)
-        GetType(CPHeaderControl).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Panels()(2), New Object() {New MouseEventArgs(MouseButtons.Left, 1, MyHeader.DrawBounds.X + 5, MyHeader.DrawBounds.Y + 5, 0)})
+        ClickHeader(Panels()(2), MouseButtons.Left)
         ClickAndAnswer("RBWindowRemovePanel", "Delete", "Yes")
         Return MyTable
     End Function
