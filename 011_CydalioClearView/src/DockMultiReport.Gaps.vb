@@ -46,20 +46,40 @@ Partial Public Class DockMultiReport
     End Function
 
     ''' <summary>
-    ''' Exports the grids of the document (or of the current panel only) to an Excel file;
-    ''' with MyShowDialog the user picks the file, else it goes to the temporary folder.
+    ''' Exports the grids of the document (or of the current panel only) to an Excel file: with MyShowDialog the user
+    ''' picks the file (.xls or .xlsx), else ExportToExcelDirect writes it.
     ''' </summary>
     Public Overrides Sub ExportToExcel(Optional ByVal MySelectedPanel As Boolean = False, Optional ByVal MyShowDialog As Boolean = True)
-        Dim myFileName As String = IO.Path.Combine(IO.Path.GetTempPath(), Me.Text & ".xls")
-        If MyShowDialog Then
-            Using myDialog As New SaveFileDialog
-                myDialog.Filter = "Excel (*.xls)|*.xls"
-                myDialog.FileName = Me.Text & ".xls"
-                If myDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-                myFileName = myDialog.FileName
-            End Using
+        If Not MyShowDialog Then
+            ExportToExcelDirect(MySelectedPanel)
+            Exit Sub
         End If
-        WriteExcelFile(MySelectedPanel, myFileName)
+        Using myDialog As New SaveFileDialog
+            myDialog.DefaultExt = ".xls"
+            myDialog.Filter = "Excel 97-2003 Workbook (*.xls)|*.xls|Excel Workbook (*.xlsx)|*.xlsx"
+            myDialog.FileName = Me.Text & ".xls"
+            If myDialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            WriteExcelFile(MySelectedPanel, myDialog.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The export without a dialog (the first commit's ExportToExcelDirect, DockMultiReport.11, left out): the book,
+    ''' named after the document, goes into the workspace's Excel folder and is opened; a document without a grid is
+    ''' told so, and a failure (no program to open the file) is shown.
+    ''' </summary>
+    Private Sub ExportToExcelDirect(ByVal MySelectedPanel As Boolean)
+        Try
+            IO.Directory.CreateDirectory(Cydalio.Common.Constants.Files.APPLICATION_EXCEL_FOLDER)
+            Dim myFileName As String = IO.Path.Combine(Cydalio.Common.Constants.Files.APPLICATION_EXCEL_FOLDER, Me.Text & Cydalio.Common.Constants.Files.EXCEL_2003_FILE_EXTENSION_DOT)
+            If WriteExcelFile(MySelectedPanel, myFileName) Then
+                Process.Start(myFileName)
+            ElseIf Not MySelectedPanel Then
+                MessageBox.Show("The book does not have any sheets to save.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        Catch myException As Exception
+            MessageBox.Show(myException.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End Try
     End Sub
 
     ''' <summary>

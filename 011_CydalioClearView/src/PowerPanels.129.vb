@@ -32,8 +32,8 @@ Partial Public Class PowerPanels
 #Region "Documents"
 
     Private Sub OnRBExportToExcel(ByVal MySender As System.Object, ByVal e As System.EventArgs)
-        ' When SaveAsExcel is set, the workbook is only saved and is not opened in Excel.
-        Dim MyOpenInExcel As Boolean = Not SaveAsExcel
+        ' SaveAsExcel (the Options' "Don't show Save As Dialog."): the workbook goes straight into the workspace and is opened.
+        Dim MyOpenInExcel As Boolean = SaveAsExcel
         Dim MyDocument As Cydalio.Win.OLAP.Source.IBaseDocument = Me.CurrentDocument
         If Not MyDocument Is Nothing Then
             ExportTable(MyDocument, False, MyOpenInExcel)
