@@ -46,7 +46,7 @@ Partial Public Class PowerPanels
             Me.RTBSegTypeSimple.Pressed = MySegmentation.Type <> SegmentationEnum.Expected AndAlso MySegmentation.Type <> SegmentationEnum.Found
             Me.RTBSegTypeMembers.Pressed = MySegmentation.Type = SegmentationEnum.Expected
             Me.RTBSegTypeContribution.Pressed = MySegmentation.Type = SegmentationEnum.Found
-            Dim MySegments As String() = MySegmentation.SegmentationCells.Cast(Of ISegmentationCell)().Select(Function(c) SegmentationTableSource.SegmentOf(c, MySegmentation.Type)).ToArray()
+            Dim MySegments As String() = MySegmentation.SegmentationCells.Cast(Of ISegmentationCell)().Select(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MySegmentation.Type)).ToArray()
             For Each MyToggle As RibbonToggleButton In {Me.RTBSegViewSelectedA, Me.RTBSegViewSelectedB, Me.RTBSegViewSelectedC, Me.RTBSegViewSelectedD, Me.RTBSegViewSelectedE, Me.RTBSegViewSelectedF, Me.RTBSegViewSelectedG, Me.RTBSegViewSelectedH, Me.RTBSegViewSelectedI, Me.RTBSegViewSelectedJ}
                 MyToggle.Visible = MySegments.Contains(MyToggle.Text)
             Next
@@ -109,7 +109,7 @@ Partial Public Class PowerPanels
         Dim MySegment As String = CType(MySender, RibbonToggleButton).Text
         Dim MyCells As New SegmentationCells
         For Each MyCell As ISegmentationCell In MySegmentation.SegmentationCells
-            If SegmentationTableSource.SegmentOf(MyCell, MySegmentation.Type) = MySegment Then MyCells.Add(MyCell)
+            If Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(MyCell, MySegmentation.Type) = MySegment Then MyCells.Add(MyCell)
         Next
         Me.SegmentationExplorer.SegmentationSegmentSource.Initialise(MyCells)
         Me.ShowExplorer(Me.SegmentationExplorer)
@@ -150,9 +150,9 @@ Partial Public Class PowerPanels
         Dim MyMeasure As String = Me.SegmentationControl.SAData.SAMeasure.Measure.UniqueName
         Dim MyCells As ISegmentationCell() = MySegmentation.SegmentationCells.Cast(Of ISegmentationCell)().ToArray()
         Dim MyPanels As New List(Of ReportPanelType)
-        For Each MySegment As String In MyCells.Select(Function(c) SegmentationTableSource.SegmentOf(c, MyType)).Distinct().OrderBy(Function(s) s)
+        For Each MySegment As String In MyCells.Select(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MyType)).Distinct().OrderBy(Function(s) s)
             Dim MySegmentName As String = MySegment
-            MyPanels.Add(SegmentPanel(MySource, MyMeasure, MySegmentName & " Segment", MyCells.Where(Function(c) SegmentationTableSource.SegmentOf(c, MyType) = MySegmentName)))
+            MyPanels.Add(SegmentPanel(MySource, MyMeasure, MySegmentName & " Segment", MyCells.Where(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MyType) = MySegmentName)))
         Next
         Dim MySheets As New ReportSheetTypes
         If MyName.StartsWith("RBSEGConnectToSheets") Then

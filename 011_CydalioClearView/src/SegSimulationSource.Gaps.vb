@@ -20,7 +20,7 @@ Partial Public Class SegSimulationSource
         Me.RBSegContribution.Checked = MySegmentation.Type = SegmentationEnum.Found
         Me.RBSegDefault.Checked = Not (Me.RBSegMembers.Checked OrElse Me.RBSegContribution.Checked)
         Dim MyCells As List(Of ISegmentationCell) = MySegmentation.SegmentationCells.Cast(Of ISegmentationCell)().ToList()
-        Dim MySegments As Integer = MyCells.Select(Function(c) SegmentationTableSource.SegmentOf(c, MySegmentation.Type)).Distinct().Count()
+        Dim MySegments As Integer = MyCells.Select(Function(c) Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(c, MySegmentation.Type)).Distinct().Count()
         Me.cboSimulation.SelectedIndex = Math.Max(0, Math.Min(Me.cboSimulation.Items.Count - 1, MySegments - 3))
         Me.txtTotalSum.Value = MyCells.Sum(Function(c) c.Value)
         Me.txtTotalMembers.Value = MyCells.Count

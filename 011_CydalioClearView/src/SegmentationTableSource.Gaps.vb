@@ -15,11 +15,6 @@ End Class
 
 Partial Public Class SegmentationTableSource
 
-    ''' <summary>The segment letter of a cell under a segmentation type, as the segmentation panel draws it.</summary>
-    Friend Shared Function SegmentOf(ByVal MyCell As Cydalio.Olap.Data.ISegmentationCell, ByVal MyType As Cydalio.Common.Analysis.SegmentationEnum) As String
-        Return Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(MyCell, MyType)
-    End Function
-
     ''' <summary>
     ''' Shows a run segmentation as the table's type segments it (the first commit's Initialise, left out in .Other, reads
     ''' headings and data tables of another segmentation model): a row for each member, greatest value first, with its
@@ -41,7 +36,7 @@ Partial Public Class SegmentationTableSource
         For Each MyCell As Cydalio.Olap.Data.ISegmentationCell In MyCells
             Dim MyRow As Integer = Me.Rows.Add().Index
             Me(MyRow, FIELD_SUBTOTAL) = MyRow
-            Me(MyRow, FIELD_SEGMENT) = SegmentOf(MyCell, mvarSegmentationType)
+            Me(MyRow, FIELD_SEGMENT) = Cydalio.BIAnalysis.Segmentation.SegmentationControl.SegmentOf(MyCell, mvarSegmentationType)
             Me(MyRow, FIELD_NAME) = MyCell.Caption
             Me(MyRow, FIELD_VALUE) = MyCell.Value
             Me(MyRow, FIELD_PERCENTAGE) = If(MyTotal = 0, 0, Math.Round(100 * MyCell.Value / MyTotal, 2))
