@@ -602,6 +602,15 @@ Partial Public Class AdomdPivotTable
                     Next
                 Next
                 Me.DisplayIconSets(CType(MyObject, Cydalio.Olap.Data.PivotMeasure))
+            Case PivotTableOperations.FormatMore
+                ' The measure's format dialog builds a format string; OK shows the measure's cells in it, Cancel changes nothing.
+                If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub
+                Using MyDialog As New Cydalio.Win.OLAP.Source.FormFormat(CType(MyObject, Cydalio.Olap.Data.PivotMeasure), Me.ColorSchema)
+                    MyDialog.ShowDialog(Me)
+                    If Not MyDialog.DialogOk Then Exit Sub
+                    CType(MyObject, Cydalio.Olap.Data.PivotMeasure).FormatString = MyDialog.Format
+                End Using
+                Me.DoThisOperation(PivotTableOperations.Format, MyObject)
             Case PivotTableOperations.IconSets_None, PivotTableOperations.IconSets_Series, PivotTableOperations.IconSets_Set
                 ' The measure's icon set applies to nothing, to each series or to the whole set.
                 If Not TypeOf MyObject Is Cydalio.Olap.Data.PivotMeasure Then Exit Sub

@@ -12,14 +12,17 @@ Partial Public Class PowerPanels
         Return TryCast(Me.PivotTable.SelectedObject, PivotMeasure)
     End Function
 
-    ''' <summary>A format button shows the selected measure's cells in its format (its caption: "#,#.00", "Currency"...).</summary>
+    ''' <summary>
+    ''' A format button shows the selected measure's cells in its format (its caption: "#,#.00", "Currency"...); the More
+    ''' button ("...") asks the pivot for the measure's format dialog.
+    ''' </summary>
     Private Sub OnSelectedFormat(ByVal MySender As Object, ByVal e As EventArgs)
         Dim MyMeasure As PivotMeasure = Me.SelectedConditionalMeasure()
         Dim MyButton As C1.Win.C1Ribbon.RibbonButton = TryCast(MySender, C1.Win.C1Ribbon.RibbonButton)
-        If MyMeasure Is Nothing OrElse MyButton Is Nothing OrElse MyButton Is Me.RBFormatMore OrElse String.IsNullOrEmpty(MyButton.Text) Then Exit Sub
-        MyMeasure.FormatString = MyButton.Text
-        Me.PivotTable.DoThisOperation(PivotTableOperations.Format, MyMeasure)
-        Me.RBFormatRemove.Enabled = True
+        If MyMeasure Is Nothing OrElse MyButton Is Nothing OrElse String.IsNullOrEmpty(MyButton.Text) Then Exit Sub
+        If MyButton IsNot Me.RBFormatMore Then MyMeasure.FormatString = MyButton.Text
+        Me.PivotTable.DoThisOperation(If(MyButton Is Me.RBFormatMore, PivotTableOperations.FormatMore, PivotTableOperations.Format), MyMeasure)
+        Me.RBFormatRemove.Enabled = Not String.IsNullOrEmpty(MyMeasure.FormatString)
     End Sub
 
     ''' <summary>Remove shows the selected measure's cells as the cube formats them again.</summary>
