@@ -666,7 +666,7 @@ Partial Class PowerPanels
         'RSBExceptionsAnalysis
         '
         Me.RSBExceptionsAnalysis.Name = "RSBExceptionsAnalysis"
-        Me.RSBExceptionsAnalysis.Text = "Exceptions Analysis"
+        Me.RSBExceptionsAnalysis.Text = "HighLight"
         '
         'RibbonSeparator28
         '
@@ -675,17 +675,17 @@ Partial Class PowerPanels
         'RMExceptionsEdit
         '
         Me.RMExceptionsEdit.Name = "RMExceptionsEdit"
-        Me.RMExceptionsEdit.Text = "Exceptions Edit"
+        Me.RMExceptionsEdit.Text = "Edit"
         '
         'RMExceptionsRemove
         '
         Me.RMExceptionsRemove.Name = "RMExceptionsRemove"
-        Me.RMExceptionsRemove.Text = "Exceptions Remove"
+        Me.RMExceptionsRemove.Text = "Remove"
         '
         'RSBDatabars
         '
         Me.RSBDatabars.Name = "RSBDatabars"
-        Me.RSBDatabars.Text = "Databars"
+        Me.RSBDatabars.Text = "Bars"
         '
         'RSBPivotStyle
         '
@@ -732,7 +732,7 @@ Partial Class PowerPanels
         'RMBorders
         '
         Me.RMBorders.Name = "RMBorders"
-        Me.RMBorders.Text = "Borders"
+        Me.RMBorders.Text = "Border"
         '
         'RTBTop
         '
@@ -802,12 +802,12 @@ Partial Class PowerPanels
         'RMGraphAxisTitle
         '
         Me.RMGraphAxisTitle.Name = "RMGraphAxisTitle"
-        Me.RMGraphAxisTitle.Text = "Graph Axis Title"
+        Me.RMGraphAxisTitle.Text = "Axis Title"
         '
         'RMGraphLegends
         '
         Me.RMGraphLegends.Name = "RMGraphLegends"
-        Me.RMGraphLegends.Text = "Graph Legends"
+        Me.RMGraphLegends.Text = "Legends"
         '
         'RMGraphDataLabels
         '
@@ -847,12 +847,12 @@ Partial Class PowerPanels
         'RMGraphAxes
         '
         Me.RMGraphAxes.Name = "RMGraphAxes"
-        Me.RMGraphAxes.Text = "Graph Axes"
+        Me.RMGraphAxes.Text = "Axes"
         '
         'RMGraphGridLines
         '
         Me.RMGraphGridLines.Name = "RMGraphGridLines"
-        Me.RMGraphGridLines.Text = "Graph Grid Lines"
+        Me.RMGraphGridLines.Text = "Gridlines"
         '
         'RBGraphReset
         '
@@ -862,12 +862,12 @@ Partial Class PowerPanels
         'RBHistoryPrevious
         '
         Me.RBHistoryPrevious.Name = "RBHistoryPrevious"
-        Me.RBHistoryPrevious.Text = "History Previous"
+        Me.RBHistoryPrevious.Text = "Previous"
         '
         'RBHistoryNext
         '
         Me.RBHistoryNext.Name = "RBHistoryNext"
-        Me.RBHistoryNext.Text = "History Next"
+        Me.RBHistoryNext.Text = "Next"
         '
         'RBNewReportOlap1
         '
@@ -920,7 +920,7 @@ Partial Class PowerPanels
         'RBPivotSwapAxis
         '
         Me.RBPivotSwapAxis.Name = "RBPivotSwapAxis"
-        Me.RBPivotSwapAxis.Text = "Pivot Swap Axis"
+        Me.RBPivotSwapAxis.Text = "Swap Axis"
         '
         'RBPivotOptions
         '
@@ -940,22 +940,22 @@ Partial Class PowerPanels
         'RBHistoryFirst
         '
         Me.RBHistoryFirst.Name = "RBHistoryFirst"
-        Me.RBHistoryFirst.Text = "History First"
+        Me.RBHistoryFirst.Text = "First"
         '
         'RBHistoryLast
         '
         Me.RBHistoryLast.Name = "RBHistoryLast"
-        Me.RBHistoryLast.Text = "History Last"
+        Me.RBHistoryLast.Text = "Last"
         '
         'RSBInsertFunctionsTop
         '
         Me.RSBInsertFunctionsTop.Name = "RSBInsertFunctionsTop"
-        Me.RSBInsertFunctionsTop.Text = "Insert Functions Top"
+        Me.RSBInsertFunctionsTop.Text = "Top"
         '
         'RSBInsertFunctionsBottom
         '
         Me.RSBInsertFunctionsBottom.Name = "RSBInsertFunctionsBottom"
-        Me.RSBInsertFunctionsBottom.Text = "Insert Functions Bottom"
+        Me.RSBInsertFunctionsBottom.Text = "Bottom"
         '
         'RibbonSeparator58
         '
@@ -964,12 +964,12 @@ Partial Class PowerPanels
         'RSBInsertFunctionsLeft
         '
         Me.RSBInsertFunctionsLeft.Name = "RSBInsertFunctionsLeft"
-        Me.RSBInsertFunctionsLeft.Text = "Insert Functions Left"
+        Me.RSBInsertFunctionsLeft.Text = "Left"
         '
         'RSBInsertFunctionsRight
         '
         Me.RSBInsertFunctionsRight.Name = "RSBInsertFunctionsRight"
-        Me.RSBInsertFunctionsRight.Text = "Insert Functions Right"
+        Me.RSBInsertFunctionsRight.Text = "Right"
         '
         'RSBRefresh
         '
@@ -1341,13 +1341,13 @@ Partial Class PowerPanels
         Me.RTConditionalAnalysis.Groups.Add(Me.RGDatabars)
         Me.RTConditionalAnalysis.Groups.Add(Me.RGIconSets)
         Me.RTConditionalAnalysis.Name = "RTConditionalAnalysis"
-        Me.RTConditionalAnalysis.Text = "Conditional Analysis"
+        Me.RTConditionalAnalysis.Text = "Conditional"
         '
         'RGConditionalSelectedMeasure
         '
         Me.RGConditionalSelectedMeasure.Items.Add(Me.RSBConditionalMeasure)
         Me.RGConditionalSelectedMeasure.Name = "RGConditionalSelectedMeasure"
-        Me.RGConditionalSelectedMeasure.Text = "Conditional Selected Measure"
+        Me.RGConditionalSelectedMeasure.Text = "Selected Measure"
         '
         'RGFormat
         '
@@ -1363,13 +1363,13 @@ Partial Class PowerPanels
         'RGHighlight
         '
         Me.RGHighlight.Name = "RGHighlight"
-        Me.RGHighlight.Text = "Highlight"
+        Me.RGHighlight.Text = "HighLight"
         '
         'RGDatabars
         '
         Me.RGDatabars.Items.Add(Me.RSBDatabars)
         Me.RGDatabars.Name = "RGDatabars"
-        Me.RGDatabars.Text = "Databars"
+        Me.RGDatabars.Text = "Data bars"
         '
         'RTSegmentationAnalysis
         '
@@ -1382,17 +1382,17 @@ Partial Class PowerPanels
         'RGSegmentationSelectedMeasure3
         '
         Me.RGSegmentationSelectedMeasure3.Name = "RGSegmentationSelectedMeasure3"
-        Me.RGSegmentationSelectedMeasure3.Text = "Segmentation Selected Measure"
+        Me.RGSegmentationSelectedMeasure3.Text = "Selected Measure"
         '
         'RGSegementationBasedOn3
         '
         Me.RGSegementationBasedOn3.Name = "RGSegementationBasedOn3"
-        Me.RGSegementationBasedOn3.Text = "Segementation Based On"
+        Me.RGSegementationBasedOn3.Text = "Based on"
         '
         'RGSegementation3View
         '
         Me.RGSegementation3View.Name = "RGSegementation3View"
-        Me.RGSegementation3View.Text = "Segementation 3View"
+        Me.RGSegementation3View.Text = "View"
         '
         'RTDistributionAnalysis
         '
@@ -1406,7 +1406,7 @@ Partial Class PowerPanels
         'RGDistributionSelectedMeasure
         '
         Me.RGDistributionSelectedMeasure.Name = "RGDistributionSelectedMeasure"
-        Me.RGDistributionSelectedMeasure.Text = "Distribution Selected Measure"
+        Me.RGDistributionSelectedMeasure.Text = "Selected Measure"
         '
         'RGLowArea
         '
@@ -1747,17 +1747,17 @@ Partial Class PowerPanels
         'RGPivotDataRowAxis
         '
         Me.RGPivotDataRowAxis.Name = "RGPivotDataRowAxis"
-        Me.RGPivotDataRowAxis.Text = "Pivot Data Row Axis"
+        Me.RGPivotDataRowAxis.Text = "Rows"
         '
         'RGPivotDataColumnAxis
         '
         Me.RGPivotDataColumnAxis.Name = "RGPivotDataColumnAxis"
-        Me.RGPivotDataColumnAxis.Text = "Pivot Data Column Axis"
+        Me.RGPivotDataColumnAxis.Text = "Columns"
         '
         'RGPivotDataFilterAxis
         '
         Me.RGPivotDataFilterAxis.Name = "RGPivotDataFilterAxis"
-        Me.RGPivotDataFilterAxis.Text = "Pivot Data Filter Axis"
+        Me.RGPivotDataFilterAxis.Text = "Filters"
         '
         'RGSegmentationAnalysisSettings
         '
@@ -1767,7 +1767,7 @@ Partial Class PowerPanels
         'RGSegmentationAnalysisConnectTo
         '
         Me.RGSegmentationAnalysisConnectTo.Name = "RGSegmentationAnalysisConnectTo"
-        Me.RGSegmentationAnalysisConnectTo.Text = "Segmentation Analysis Connect To"
+        Me.RGSegmentationAnalysisConnectTo.Text = "Connect to"
         '
         'RGHistory
         '
@@ -1786,7 +1786,7 @@ Partial Class PowerPanels
         Me.RGPivotInsertFunctions.Items.Add(Me.RSBInsertFunctionsLeft)
         Me.RGPivotInsertFunctions.Items.Add(Me.RSBInsertFunctionsRight)
         Me.RGPivotInsertFunctions.Name = "RGPivotInsertFunctions"
-        Me.RGPivotInsertFunctions.Text = "Pivot Insert Functions"
+        Me.RGPivotInsertFunctions.Text = "Insert"
         '
         'RLRefresh
         '
@@ -2044,22 +2044,22 @@ Partial Class PowerPanels
         Me.RGTextEffect.Items.Add(Me.RSeparatorNew)
         Me.RGTextEffect.Items.Add(Me.RibbonSeparator23)
         Me.RGTextEffect.Name = "RGTextEffect"
-        Me.RGTextEffect.Text = "Text Effect"
+        Me.RGTextEffect.Text = "Effects"
         '
         'RTBTextEffectFlat
         '
         Me.RTBTextEffectFlat.Name = "RTBTextEffectFlat"
-        Me.RTBTextEffectFlat.Text = "Text Effect Flat"
+        Me.RTBTextEffectFlat.Text = "Flat"
         '
         'RTBTextEffectInset
         '
         Me.RTBTextEffectInset.Name = "RTBTextEffectInset"
-        Me.RTBTextEffectInset.Text = "Text Effect Inset"
+        Me.RTBTextEffectInset.Text = "Inset"
         '
         'RTBTextEffectRaised
         '
         Me.RTBTextEffectRaised.Name = "RTBTextEffectRaised"
-        Me.RTBTextEffectRaised.Text = "Text Effect Raised"
+        Me.RTBTextEffectRaised.Text = "Raised"
         '
         'RibbonListItem2
         '
@@ -2097,12 +2097,12 @@ Partial Class PowerPanels
         'RGPivotOptionsDisplay
         '
         Me.RGPivotOptionsDisplay.Name = "RGPivotOptionsDisplay"
-        Me.RGPivotOptionsDisplay.Text = "Pivot Options Display"
+        Me.RGPivotOptionsDisplay.Text = "Display"
         '
         'RGPivotOptionsShowHide
         '
         Me.RGPivotOptionsShowHide.Name = "RGPivotOptionsShowHide"
-        Me.RGPivotOptionsShowHide.Text = "Pivot Options Show Hide"
+        Me.RGPivotOptionsShowHide.Text = "Show/Hide"
         '
         'RGPivotDataGeneral
         '
@@ -2304,7 +2304,7 @@ Partial Class PowerPanels
         'RMExceptionsView
         '
         Me.RMExceptionsView.Name = "RMExceptionsView"
-        Me.RMExceptionsView.Text = "Exceptions View"
+        Me.RMExceptionsView.Text = "View"
         '
         'RLPrintDescription
         '
@@ -2521,7 +2521,7 @@ Partial Class PowerPanels
         'RMParameters
         '
         Me.RMParameters.Name = "RMParameters"
-        Me.RMParameters.Text = "Parameters"
+        Me.RMParameters.Text = "Mean"
         '
         'RTGParameters
         '
@@ -2530,72 +2530,72 @@ Partial Class PowerPanels
         'RBParameters_Mean
         '
         Me.RBParameters_Mean.Name = "RBParameters_Mean"
-        Me.RBParameters_Mean.Text = "Parameters Mean"
+        Me.RBParameters_Mean.Text = "Mean"
         '
         'RBParameters_Median
         '
         Me.RBParameters_Median.Name = "RBParameters_Median"
-        Me.RBParameters_Median.Text = "Parameters Median"
+        Me.RBParameters_Median.Text = "Median"
         '
         'RBParameters_0315_Average
         '
         Me.RBParameters_0315_Average.Name = "RBParameters_0315_Average"
-        Me.RBParameters_0315_Average.Text = "Parameters 0315 Average"
+        Me.RBParameters_0315_Average.Text = "0.315 average"
         '
         'RBParameters_1685_Average
         '
         Me.RBParameters_1685_Average.Name = "RBParameters_1685_Average"
-        Me.RBParameters_1685_Average.Text = "Parameters 1685 Average"
+        Me.RBParameters_1685_Average.Text = "1.685 average"
         '
         'RBParameters_005_Average
         '
         Me.RBParameters_005_Average.Name = "RBParameters_005_Average"
-        Me.RBParameters_005_Average.Text = "Parameters 005 Average"
+        Me.RBParameters_005_Average.Text = "0.05 average"
         '
         'RBParameters_195Average
         '
         Me.RBParameters_195Average.Name = "RBParameters_195Average"
-        Me.RBParameters_195Average.Text = "Parameters 195Average"
+        Me.RBParameters_195Average.Text = "1.95 average"
         '
         'RBParameters_Average_STdDev
         '
         Me.RBParameters_Average_STdDev.Name = "RBParameters_Average_STdDev"
-        Me.RBParameters_Average_STdDev.Text = "Parameters Average S Td Dev"
+        Me.RBParameters_Average_STdDev.Text = "Average - StdDev"
         '
         'RBParameters_Average_And_StdDev
         '
         Me.RBParameters_Average_And_StdDev.Name = "RBParameters_Average_And_StdDev"
-        Me.RBParameters_Average_And_StdDev.Text = "Parameters Average And Std Dev"
+        Me.RBParameters_Average_And_StdDev.Text = "Average + StdDev"
         '
         'RBParameters_Average_3_StdDev
         '
         Me.RBParameters_Average_3_StdDev.Name = "RBParameters_Average_3_StdDev"
-        Me.RBParameters_Average_3_StdDev.Text = "Parameters Average 3 Std Dev"
+        Me.RBParameters_Average_3_StdDev.Text = "Average - 3 StdDev"
         '
         'RBParameters_Average_And_3_StdDev
         '
         Me.RBParameters_Average_And_3_StdDev.Name = "RBParameters_Average_And_3_StdDev"
-        Me.RBParameters_Average_And_3_StdDev.Text = "Parameters Average And 3 Std Dev"
+        Me.RBParameters_Average_And_3_StdDev.Text = "Average + 3 StdDev"
         '
         'RBParameters_20_Maximum
         '
         Me.RBParameters_20_Maximum.Name = "RBParameters_20_Maximum"
-        Me.RBParameters_20_Maximum.Text = "Parameters 20 Maximum"
+        Me.RBParameters_20_Maximum.Text = "20% maximum"
         '
         'RBParameters_40_Maximum
         '
         Me.RBParameters_40_Maximum.Name = "RBParameters_40_Maximum"
-        Me.RBParameters_40_Maximum.Text = "Parameters 40 Maximum"
+        Me.RBParameters_40_Maximum.Text = "40% maximum"
         '
         'RBParameters_60_Maximum
         '
         Me.RBParameters_60_Maximum.Name = "RBParameters_60_Maximum"
-        Me.RBParameters_60_Maximum.Text = "Parameters 60 Maximum"
+        Me.RBParameters_60_Maximum.Text = "60% maximum"
         '
         'RBParameters_80_Maximum
         '
         Me.RBParameters_80_Maximum.Name = "RBParameters_80_Maximum"
-        Me.RBParameters_80_Maximum.Text = "Parameters 80 Maximum"
+        Me.RBParameters_80_Maximum.Text = "80% maximum"
         '
         'RTBReferenceColor
         '
@@ -2604,7 +2604,7 @@ Partial Class PowerPanels
         'RLReferenceColor
         '
         Me.RLReferenceColor.Name = "RLReferenceColor"
-        Me.RLReferenceColor.Text = "Reference Color"
+        Me.RLReferenceColor.Text = "Color"
         '
         'RCPReferenceColor
         '
@@ -2614,22 +2614,22 @@ Partial Class PowerPanels
         'RLHeaderCompass
         '
         Me.RLHeaderCompass.Name = "RLHeaderCompass"
-        Me.RLHeaderCompass.Text = "Header Compass"
+        Me.RLHeaderCompass.Text = "Compass"
         '
         'RLHeaderMore
         '
         Me.RLHeaderMore.Name = "RLHeaderMore"
-        Me.RLHeaderMore.Text = "Header More"
+        Me.RLHeaderMore.Text = "More"
         '
         'RLFooterCompass
         '
         Me.RLFooterCompass.Name = "RLFooterCompass"
-        Me.RLFooterCompass.Text = "Footer Compass"
+        Me.RLFooterCompass.Text = "Compass"
         '
         'RLFooterMore
         '
         Me.RLFooterMore.Name = "RLFooterMore"
-        Me.RLFooterMore.Text = "Footer More"
+        Me.RLFooterMore.Text = "More"
         '
         'RBHeaderStyle
         '
@@ -2649,22 +2649,22 @@ Partial Class PowerPanels
         'RTBHeaderCompassNorth
         '
         Me.RTBHeaderCompassNorth.Name = "RTBHeaderCompassNorth"
-        Me.RTBHeaderCompassNorth.Text = "Header Compass North"
+        Me.RTBHeaderCompassNorth.Text = "North"
         '
         'RTBHeaderCompassSouth
         '
         Me.RTBHeaderCompassSouth.Name = "RTBHeaderCompassSouth"
-        Me.RTBHeaderCompassSouth.Text = "Header Compass South"
+        Me.RTBHeaderCompassSouth.Text = "South"
         '
         'RTBHeaderCompassEast
         '
         Me.RTBHeaderCompassEast.Name = "RTBHeaderCompassEast"
-        Me.RTBHeaderCompassEast.Text = "Header Compass East"
+        Me.RTBHeaderCompassEast.Text = "East"
         '
         'RTBHeaderCompassWest
         '
         Me.RTBHeaderCompassWest.Name = "RTBHeaderCompassWest"
-        Me.RTBHeaderCompassWest.Text = "Header Compass West"
+        Me.RTBHeaderCompassWest.Text = "West"
         '
         'RTBFooterVisible
         '
@@ -2674,22 +2674,22 @@ Partial Class PowerPanels
         'RTBFooterCompassNorth
         '
         Me.RTBFooterCompassNorth.Name = "RTBFooterCompassNorth"
-        Me.RTBFooterCompassNorth.Text = "Footer Compass North"
+        Me.RTBFooterCompassNorth.Text = "North"
         '
         'RTBFooterCompassSouth
         '
         Me.RTBFooterCompassSouth.Name = "RTBFooterCompassSouth"
-        Me.RTBFooterCompassSouth.Text = "Footer Compass South"
+        Me.RTBFooterCompassSouth.Text = "South"
         '
         'RTBFooterCompassEast
         '
         Me.RTBFooterCompassEast.Name = "RTBFooterCompassEast"
-        Me.RTBFooterCompassEast.Text = "Footer Compass East"
+        Me.RTBFooterCompassEast.Text = "East"
         '
         'RTBFooterCompassWest
         '
         Me.RTBFooterCompassWest.Name = "RTBFooterCompassWest"
-        Me.RTBFooterCompassWest.Text = "Footer Compass West"
+        Me.RTBFooterCompassWest.Text = "West"
         '
         'RBGraph3DAxisXRotated
         '
@@ -2807,17 +2807,17 @@ Partial Class PowerPanels
         'RBGraph3DTypeBar
         '
         Me.RBGraph3DTypeBar.Name = "RBGraph3DTypeBar"
-        Me.RBGraph3DTypeBar.Text = "Graph 3D Type Bar"
+        Me.RBGraph3DTypeBar.Text = "Bar"
         '
         'RBGraph3DTypeScatter
         '
         Me.RBGraph3DTypeScatter.Name = "RBGraph3DTypeScatter"
-        Me.RBGraph3DTypeScatter.Text = "Graph 3D Type Scatter"
+        Me.RBGraph3DTypeScatter.Text = "Scatter"
         '
         'RBGraph3DTypeSurface
         '
         Me.RBGraph3DTypeSurface.Name = "RBGraph3DTypeSurface"
-        Me.RBGraph3DTypeSurface.Text = "Graph 3D Type Surface"
+        Me.RBGraph3DTypeSurface.Text = "Surface"
         '
         'MenuCopy
         '

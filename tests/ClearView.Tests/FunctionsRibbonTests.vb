@@ -111,9 +111,10 @@ Public Class FunctionsRibbonTests
         Dim MyRight As C1.Win.C1Ribbon.RibbonSplitButton = WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonSplitButton)(mvarWindow, "RSBInsertFunctionsRight")
         Assert.Equal({"Static Functions", "Sums", "Average", "", "% in Series", "% in Set", "", "Maximum", "Minimum", "", "Count", "Std Dev", "", "Difference", "Rank", "Graphs", "Sparklines", "Dynamic Functions", "Sums", "Average"},
                      MyRight.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Select(Function(i) i.Text).ToArray())
-        For Each MyCaption As String() In {({"RBExceptionTop10Items", "10 Items"}), ({"RLExceptionTop", "Top"}), ({"RBExceptionBottom25Items", "25 Items"}), ({"RBDataBarsSeries", "Series"}), ({"RBIconSetsSeries", "Series"}), ({"RBIconSetsView", "View"}), ({"RBFormatRemove", "Remove"})}
+        For Each MyCaption As String() In {({"RBExceptionTop10Items", "10 Items"}), ({"RLExceptionTop", "Top"}), ({"RBExceptionBottom25Items", "25 Items"}), ({"RBDataBarsSeries", "Series"}), ({"RBIconSetsSeries", "Series"}), ({"RBIconSetsView", "View"}), ({"RBFormatRemove", "Remove"}), ({"RBParameters_195Average", "1.95 average"}), ({"RBParameters_Average_STdDev", "Average - StdDev"})}
             Assert.Equal(MyCaption(1), WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonItem)(mvarWindow, MyCaption(0)).Text)
         Next
+        Assert.Equal({"Based on", "View"}, FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().SelectMany(Function(b) b.Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)()).Where(Function(g) g.Name.StartsWith("RGSegementation")).Select(Function(g) g.Text).ToArray())
     End Sub
 
 End Class
