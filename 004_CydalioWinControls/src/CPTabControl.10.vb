@@ -112,7 +112,7 @@ Partial Public Class CPTabControl
                     flag = MyRect.Contains(e.X, e.Y)
                     If flag Then
                         If e.Button = MouseButtons.Left Then
-                            SelectPage(MyPage)
+                            ChangePage(MyPage)
                             Exit For
                         End If
                     End If

@@ -167,6 +167,32 @@ Public Class DistributionRibbonTests
         Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
+    ''' <summary>Issue 44: a left click on the explorer's Graph tab shows the graph page alone, as the selected page.</summary>
+    <Fact>
+    Public Sub ALeftClickOnTheExplorersGraphTabShowsTheGraphPageAlone()
+        Me.RunAndOpenTheRangeData()
+        Dim MyTabs As Cydalio.Win.Controls.CPTabControl = FindAll(Of Cydalio.Win.Controls.CPTabControl)(mvarWindow.DistributionExplorer).Single()
+        Dim MyPages As Cydalio.Win.Controls.CPTabPage() = MyTabs.CPTabPages.Cast(Of Cydalio.Win.Controls.CPTabPage)().ToArray()
+        Dim MyTab As Drawing.Rectangle = CType(GetType(Cydalio.Win.Controls.CPTabPage).GetProperty("TabRect", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MyPages(2), Nothing), Drawing.Rectangle)
+        Dim MyClick As New MouseEventArgs(MouseButtons.Left, 1, MyTab.X + MyTab.Width \ 2, MyTab.Y + MyTab.Height \ 2, 0)
+
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyTabs, New Object() {MyClick})
+
+        Assert.Equal("Graph", MyPages(2).Text)
+        Assert.Equal(2, MyTabs.SelectedPageIndex)
+        Assert.Equal(New Boolean() {False, False, True}, MyPages.Select(Function(p) p.Visible).ToArray())
+    End Sub
+
+    ''' <summary>Executes Quantity by month, picks Quantity on the Distribution Analysis tab, runs it and opens the explorer's Range Data; gives the tab's items.</summary>
+    Private Function RunAndOpenTheRangeData() As List(Of C1.Win.C1Ribbon.RibbonItem)
+        Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionShowRangeData").PerformClick()
+        Return MyItems
+    End Function
+
     ''' <summary>Each value of the table's data column lies in one range of the analysis and its cell has that range's colour.</summary>
     Private Sub AssertEachCellHasTheColourOfItsRange(ByVal MyTable As Cydalio.Win.OLAP.PivotTable, ByVal MyAnalysis As IDistributionAnalysis)
         Dim MyColumn As Integer = MyTable.Cols.Fixed
