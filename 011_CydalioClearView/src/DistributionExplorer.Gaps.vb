@@ -68,6 +68,7 @@ Partial Public Class DistributionExplorer
 
     Private Sub RefreshDistributionView()
         Me.PrepareRangeAnalysisGrid()
+        Me.ClearRangeGraph()
         If Me.DistributionAnalysis IsNot Nothing Then Me.PrepareRangeGraph(Me.DistributionAnalysis)
     End Sub
 

@@ -170,10 +170,12 @@ Partial Public Class PowerPanels
 #End Region
 
     ''' <summary>
-    ''' Runs the open analysis again on the pivot table (OnDistributionRun).
+    ''' Runs the open analysis again on the pivot table (OnDistributionRun); the distribution explorer then shows its
+    ''' ranges with the cells the run found (DistributionAnalysisChanged).
     ''' </summary>
     Private Sub RefreshDistributionAnalysis()
         Me.OnDistributionRun(Me, EventArgs.Empty)
+        Me.DistributionAnalysisChanged(Me, EventArgs.Empty)
     End Sub
 
     ''' <summary>

@@ -183,6 +183,30 @@ Public Class DistributionRibbonTests
         Assert.Equal(New Boolean() {False, False, True}, MyPages.Select(Function(p) p.Visible).ToArray())
     End Sub
 
+    ''' <summary>
+    ''' Issue 44: the explorer's graph charts one series, the ranges' current counts, however often it is shown again; a Low
+    ''' Area segment count changed while it is open lists the new ranges' cells in Range data and charts their counts.
+    ''' </summary>
+    <Fact>
+    Public Sub TheOpenExplorerChartsOneSeriesOfTheCurrentRangesCountsAfterALowAreaChange()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.RunAndOpenTheRangeData()
+        Dim MyAnalysis As IDistributionAnalysis = mvarWindow.DistributionAnalysis
+        Dim MyChart As C1.Win.C1Chart.C1Chart = FindAll(Of C1.Win.C1Chart.C1Chart)(mvarWindow.DistributionExplorer).Single()
+        Dim MyData As C1.Win.C1FlexGrid.C1FlexGrid = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(mvarWindow.DistributionExplorer).Single(Function(g) g.Name = "GridRangeAnalysis")
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionShowRanges").PerformClick()
+        Assert.Equal(1, MyChart.ChartGroups(0).ChartData.SeriesList.Count)
+
+        MyItems.Single(Function(i) i.Name = "RTBLowAreaSegments_10").PerformClick()
+
+        Assert.Equal(15, MyAnalysis.Ranges.Count)
+        Dim MyListed As String() = Enumerable.Range(MyData.Rows.Fixed, MyData.Rows.Count - MyData.Rows.Fixed).Where(Function(r) Not MyData.Rows(r).IsNode).Select(Function(r) CStr(MyData(r, 1)) & "|" & CStr(MyData(r, 2))).ToArray()
+        Assert.Equal(24, MyListed.Length)
+        Assert.Equal(MyAnalysis.Ranges.SelectMany(Function(g) g.Cells.Select(Function(c) g.Caption & "|" & c.Caption)).ToArray(), MyListed)
+        Assert.Equal(1, MyChart.ChartGroups(0).ChartData.SeriesList.Count)
+        Dim MyCounts As C1.Win.C1Chart.ChartDataArray = MyChart.ChartGroups(0).ChartData.SeriesList(0).Y
+        Assert.Equal(MyAnalysis.Ranges.Select(Function(g) CDbl(g.Cells.Count)).ToArray(), Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
+    End Sub
+
     ''' <summary>Executes Quantity by month, picks Quantity on the Distribution Analysis tab, runs it and opens the explorer's Range Data; gives the tab's items.</summary>
     Private Function RunAndOpenTheRangeData() As List(Of C1.Win.C1Ribbon.RibbonItem)
         Me.ExecuteMonthlyQuantities()
