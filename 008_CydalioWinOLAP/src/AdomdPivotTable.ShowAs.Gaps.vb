@@ -75,28 +75,78 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>Takes the calculated lines of the mode off the grid and out of CalculatedRowCols.</summary>
     Protected Overrides Sub OnRemoveAs(ByVal MyMode As PivotShowMode)
+        Me.RemoveCalculatedLines(Function(C) C.PivotShowMode = MyMode AndAlso Not TypeOf C Is DynamicRowCol)
+        Me.CalculatedRowCols.RemoveAll(Function(C) C.PivotShowMode = MyMode)
+    End Sub
+
+    ''' <summary>Takes the calculated lines that match off the grid.</summary>
+    Private Sub RemoveCalculatedLines(ByVal MyMatch As Func(Of CalculatedRowCol, Boolean))
         For MyRow As Integer = Me.Rows.Count - 1 To 0 Step -1
             Dim MyCalculated As CalculatedRowCol = TryCast(Me.Rows(MyRow).UserData, CalculatedRowCol)
-            If MyCalculated Is Nothing OrElse MyCalculated.PivotShowMode <> MyMode Then Continue For
+            If MyCalculated Is Nothing OrElse Not MyMatch(MyCalculated) Then Continue For
             Me.Rows.Remove(MyRow)
             If MyRow < mvarStartRow Then mvarStartRow -= 1
         Next
         For MyColumn As Integer = Me.Cols.Count - 1 To 0 Step -1
             Dim MyCalculated As CalculatedRowCol = TryCast(Me.Cols(MyColumn).UserData, CalculatedRowCol)
-            If MyCalculated Is Nothing OrElse MyCalculated.PivotShowMode <> MyMode Then Continue For
+            If MyCalculated Is Nothing OrElse Not MyMatch(MyCalculated) Then Continue For
             Me.Cols.Remove(MyColumn)
             If MyColumn < mvarStartColumn Then mvarStartColumn -= 1
         Next
-        Me.CalculatedRowCols.RemoveAll(Function(C) C.PivotShowMode = MyMode)
     End Sub
 
-    ''' <summary>The grid functions shown before the table laid its result out again are shown on the new one.</summary>
+    ''' <summary>A dynamic function's line (PivotTable.DynamicFunctions), kept out of CalculatedRowCols.</summary>
+    Private Class DynamicRowCol
+        Inherits CalculatedRowCol
+        Public Sub New(ByVal MyIndex As Integer, ByVal MyMode As PivotShowMode)
+            MyBase.New(MyIndex, MyMode)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Takes the dynamic functions' lines off and adds a line for each one shown, last:
+    ''' each data column's (Top, Bottom) or data row's (Left, Right) sum or average of the data cells the table shows now.
+    ''' </summary>
+    Protected Overrides Sub OnShowDynamicFunctions()
+        Me.RemoveCalculatedLines(Function(C) TypeOf C Is DynamicRowCol)
+        If mvarCellSet Is Nothing Then Exit Sub
+        Me.BeginUpdate()
+        Try
+            For Each MyMode As PivotShowMode In Me.DynamicFunctions
+                Dim MyFamily As String = Nothing, MySide As String = Nothing
+                GetShowAsFunction(MyMode, MyFamily, MySide)
+                Dim IsColumn As Boolean = (MySide = "Left" OrElse MySide = "Right")
+                Dim MyLines As List(Of Integer) = GetDataLines(IsColumn), MySeries As List(Of Integer) = GetDataLines(Not IsColumn)
+                If MyLines.Count = 0 OrElse MySeries.Count = 0 Then Continue For
+                Dim MyValues As List(Of Double?) = MyLines.Select(Function(L) GetSeriesFunction(MyFamily, Me.GetShowAsValues(L, MySeries, IsColumn))).ToList()
+                Dim MyIndex As Integer = Me.AddShowAsLine(IsColumn, MySide = "Left" OrElse MySide = "Top", MyMode, True)
+                Dim MyHeader As Integer = If(IsColumn, Me.Rows.Fixed, Me.Cols.Fixed)
+                If MyHeader > 0 Then
+                    If IsColumn Then Me(MyHeader - 1, MyIndex) = MyFamily Else Me(MyIndex, MyHeader - 1) = MyFamily
+                End If
+                If IsColumn Then Me.Cols(MyIndex).Format = "#,##0.##" Else Me.Rows(MyIndex).Format = "#,##0.##"
+                For MyPosition As Integer = 0 To MyLines.Count - 1
+                    If Not MyValues(MyPosition).HasValue Then Continue For
+                    If IsColumn Then Me(MyLines(MyPosition), MyIndex) = MyValues(MyPosition).Value Else Me(MyIndex, MyLines(MyPosition)) = MyValues(MyPosition).Value
+                Next
+            Next
+        Finally
+            Me.EndUpdate()
+        End Try
+    End Sub
+
+    ''' <summary>The grid functions, static and dynamic, shown before the table laid its result out again are shown on the new one.</summary>
     Private Sub ShowCalculatedRowCols()
         Dim MyModes As List(Of PivotShowMode) = Me.CalculatedRowCols.Select(Function(C) C.PivotShowMode).Distinct().ToList()
         Me.CalculatedRowCols.Clear()
+        ' The new result's lines are all data lines (the grid keeps its lines' user data as it resizes).
+        For Each MyLine As C1.Win.C1FlexGrid.RowCol In Me.Rows.Cast(Of C1.Win.C1FlexGrid.RowCol)().Concat(Me.Cols.Cast(Of C1.Win.C1FlexGrid.RowCol)())
+            If TypeOf MyLine.UserData Is CalculatedRowCol Then MyLine.UserData = Nothing
+        Next
         For Each MyMode As PivotShowMode In MyModes
             Me.OnShowAs(MyMode)
         Next
+        Me.OnShowDynamicFunctions()
     End Sub
 
     ''' <summary>
@@ -116,8 +166,8 @@ Partial Public Class AdomdPivotTable
         Return MySide <> "SubTotal" AndAlso {"Sums", "Average", "PercentInSet", "PercentInSeries", "Max", "Min", "Rank", "Difference", "STDDev", "Occurences", "SparkLines"}.Contains(MyFamily)
     End Function
 
-    ''' <summary>Adds a calculated column (row) before or after the data lines and returns its index.</summary>
-    Private Function AddShowAsLine(ByVal IsColumn As Boolean, ByVal IsBefore As Boolean, ByVal MyMode As PivotShowMode) As Integer
+    ''' <summary>Adds a calculated column (row), a dynamic function's too, before or after the data lines and returns its index.</summary>
+    Private Function AddShowAsLine(ByVal IsColumn As Boolean, ByVal IsBefore As Boolean, ByVal MyMode As PivotShowMode, Optional ByVal IsDynamic As Boolean = False) As Integer
         Dim MyLine As C1.Win.C1FlexGrid.RowCol
         If IsColumn Then
             MyLine = If(IsBefore, Me.Cols.Insert(mvarStartColumn), Me.Cols.Add())
@@ -126,8 +176,8 @@ Partial Public Class AdomdPivotTable
             MyLine = If(IsBefore, CType(Me.Rows.Insert(mvarStartRow), C1.Win.C1FlexGrid.RowCol), Me.Rows.Add())
             If IsBefore Then mvarStartRow += 1
         End If
-        MyLine.UserData = New CalculatedRowCol(MyLine.Index, MyMode)
-        Me.CalculatedRowCols.Add(CType(MyLine.UserData, CalculatedRowCol))
+        MyLine.UserData = If(IsDynamic, New DynamicRowCol(MyLine.Index, MyMode), New CalculatedRowCol(MyLine.Index, MyMode))
+        If Not IsDynamic Then Me.CalculatedRowCols.Add(CType(MyLine.UserData, CalculatedRowCol))
         Return MyLine.Index
     End Function
 

@@ -11,6 +11,27 @@ Partial Public Class PowerPanels
     ''' SetSparkline).
     ''' </summary>
     Private Sub OnInsertFunctionsAs(ByVal MySender As Object, ByVal e As System.EventArgs)
+        ' A Dynamic Functions toggle (no show mode) flips the table's dynamic line of its function and side.
+        If Me.PivotTable IsNot Nothing Then
+            Select Case True
+                Case MySender Is RTBDynamicFunctionsSumsTop
+                    Me.PivotTable.ShowDynamicSumsTop = Not Me.PivotTable.ShowDynamicSumsTop
+                Case MySender Is RTBDynamicFunctionsSumsBottom
+                    Me.PivotTable.ShowDynamicSumsBottom = Not Me.PivotTable.ShowDynamicSumsBottom
+                Case MySender Is RTBDynamicFunctionsSumsLeft
+                    Me.PivotTable.ShowDynamicSumsLeft = Not Me.PivotTable.ShowDynamicSumsLeft
+                Case MySender Is RTBDynamicFunctionsSumsRight
+                    Me.PivotTable.ShowDynamicSumsRight = Not Me.PivotTable.ShowDynamicSumsRight
+                Case MySender Is RTBDynamicFunctionsAverageTop
+                    Me.PivotTable.ShowDynamicAverageTop = Not Me.PivotTable.ShowDynamicAverageTop
+                Case MySender Is RTBDynamicFunctionsAverageBottom
+                    Me.PivotTable.ShowDynamicAverageBottom = Not Me.PivotTable.ShowDynamicAverageBottom
+                Case MySender Is RTBDynamicFunctionsAverageLeft
+                    Me.PivotTable.ShowDynamicAverageLeft = Not Me.PivotTable.ShowDynamicAverageLeft
+                Case MySender Is RTBDynamicFunctionsAverageRight
+                    Me.PivotTable.ShowDynamicAverageRight = Not Me.PivotTable.ShowDynamicAverageRight
+            End Select
+        End If
         Dim MyButton As RibbonToggleButton = TryCast(MySender, RibbonToggleButton)
         If MyButton Is Nothing OrElse Not TypeOf MyButton.Tag Is PivotShowMode OrElse Me.PivotTable Is Nothing Then Return
         Me.PivotTable.ShowData(CType(MyButton.Tag, PivotShowMode))

@@ -60,6 +60,33 @@ Public Class FunctionsRibbonTests
     End Sub
 
     <Fact>
+    Public Sub TheDynamicSumsAndAverageBottomButtonsAddRowsOfEachColumnsSumAndAverageAndASecondClickTakesThemOff()
+        Dim MyTable As PivotTable = OpenTable()
+        Dim MyColumns As Integer() = Enumerable.Range(MyTable.Cols.Fixed, MyTable.Cols.Count - MyTable.Cols.Fixed).ToArray()
+        Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonSplitButton)(mvarWindow, "RSBInsertFunctionsBottom").Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().ToList()
+        Dim MyDynamic As C1.Win.C1Ribbon.RibbonToggleButton() = MyItems.Skip(MyItems.FindIndex(Function(i) i.Text = "Dynamic Functions")).OfType(Of C1.Win.C1Ribbon.RibbonToggleButton)().ToArray()
+        Assert.Equal({"Sums", "Average"}, MyDynamic.Select(Function(b) b.Text))
+
+        Toggle(MyDynamic(0))
+        Toggle(MyDynamic(1))
+
+        Assert.Equal(MyTable.Rows.Fixed + MyRows.Length + 2, MyTable.Rows.Count)
+        For Each MyColumn As Integer In MyColumns
+            Dim MyValues As Double() = MyRows.Select(Function(r) CDbl(MyTable.GetCellValue(r, MyColumn))).ToArray()
+            Assert.Equal(MyValues.Sum(), CDbl(MyTable(MyTable.Rows.Count - 2, MyColumn)), 6)
+            Assert.Equal(MyValues.Average(), CDbl(MyTable(MyTable.Rows.Count - 1, MyColumn)), 6)
+        Next
+
+        Toggle(MyDynamic(0))
+
+        Assert.Equal(MyTable.Rows.Fixed + MyRows.Length + 1, MyTable.Rows.Count)
+        Assert.Equal("Average", MyTable(MyTable.Rows.Count - 1, MyTable.Cols.Fixed - 1))
+        Toggle(MyDynamic(1))
+        Assert.Equal(MyTable.Rows.Fixed + MyRows.Length, MyTable.Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub TheSparklinesRightButtonAddsAColumnThatDrawsEachRowsValues()
         Dim MyTable As PivotTable = OpenTable()
         Dim MyColumns As Integer() = Enumerable.Range(MyTable.Cols.Fixed, MyTable.Cols.Count - MyTable.Cols.Fixed).ToArray()

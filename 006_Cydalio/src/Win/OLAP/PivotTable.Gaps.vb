@@ -189,5 +189,95 @@ Namespace Win.OLAP
             Me.ChangeDataSource(Me.QueryDataSource)
         End Sub
 
+        ''' <summary>
+        ''' The insert-function menus' Dynamic Functions: each shown one (by the show mode of its function and side) is a
+        ''' line of each data column's (Top, Bottom) or data row's (Left, Right) sum or average, which the table computes
+        ''' again from the cells it shows each time it lays them out (OnShowDynamicFunctions), where a static function's
+        ''' line (ShowData) keeps the values of the cells it was shown on.
+        ''' </summary>
+        Protected ReadOnly DynamicFunctions As New List(Of PivotShowMode)
+
+        Public Property ShowDynamicSumsTop As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.SumsTop)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.SumsTop, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicSumsBottom As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.SumsBottom)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.SumsBottom, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicSumsLeft As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.SumsLeft)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.SumsLeft, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicSumsRight As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.SumsRight)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.SumsRight, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicAverageTop As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.AverageTop)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.AverageTop, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicAverageBottom As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.AverageBottom)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.AverageBottom, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicAverageLeft As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.AverageLeft)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.AverageLeft, value)
+            End Set
+        End Property
+
+        Public Property ShowDynamicAverageRight As Boolean
+            Get
+                Return Me.DynamicFunctions.Contains(PivotShowMode.AverageRight)
+            End Get
+            Set(ByVal value As Boolean)
+                Me.SetDynamicFunction(PivotShowMode.AverageRight, value)
+            End Set
+        End Property
+
+        Private Sub SetDynamicFunction(ByVal MyMode As PivotShowMode, ByVal MyShow As Boolean)
+            If MyShow = Me.DynamicFunctions.Contains(MyMode) Then Exit Sub
+            If MyShow Then Me.DynamicFunctions.Add(MyMode) Else Me.DynamicFunctions.Remove(MyMode)
+            Me.OnShowDynamicFunctions()
+        End Sub
+
+        ''' <summary>Lays the shown dynamic functions' lines out again on the table's cells.</summary>
+        Protected Overridable Sub OnShowDynamicFunctions()
+        End Sub
+
     End Class
 End Namespace
