@@ -374,7 +374,8 @@ Public Class SolutionFolder
             ' exception is thrown and the method returns Nothing.
             Microsoft.VisualBasic.FileIO.FileSystem.CopyDirectory(MyItem.DisplayLocation, myLocation, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs)
 
-            myNewFolder = New SolutionFolder(Me.Solution, Me, myLocation)
+            ' The location as the disk lists it, so the folders, read from disk when there were none, hold it once.
+            myNewFolder = New SolutionFolder(Me.Solution, Me, New IO.DirectoryInfo(myLocation).FullName)
 
             myFolderName = myNewFolder.DisplayName
 
@@ -390,7 +391,8 @@ Public Class SolutionFolder
 
                 Me.SolutionFolders.Add(myNewFolder)
 
-                Return myNewFolder
+                ' The listed folder is returned: the one read from disk, if it was.
+                Return Me.SolutionFolders(myNewFolder.DisplayLocation)
 
             End If
 

@@ -202,6 +202,8 @@ Public Class SolutionsExplorerTests
             Assert.False(Directory.Exists(Path.Combine(MyReports, "Made", "Inner")))
             Assert.Equal({"Saved"}, Texts(Node(MyName, "Reports", "Made")))
             Assert.Equal({"Inner"}, Texts(Node(MyName, "Reports", "Renamed")))
+            ' The folder that had no subfolders lists it once (Save's location tree reads that list).
+            Assert.Single(CType(Node(MyName, "Reports", "Renamed").Tag, SolutionFolder).SolutionFolders)
 
             ' Properties shows the file's name, location, size and last change.
             Dim MyProperties As String = Nothing
