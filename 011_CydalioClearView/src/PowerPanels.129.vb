@@ -211,7 +211,8 @@ Partial Public Class PowerPanels
         If DockingTabFill.TabPages.Count > 0 Then
             If Not DockingTabFill.SelectedTab Is Nothing Then
                 For Each MyTabPage In DockingTabFill.TabPages
-                    If Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.GetType Is GetType(SolutionFile) Then
+                    ' Pages that are no document (the start page) are passed over, as IsSolutionFileOpened passes them.
+                    If TypeOf MyTabPage Is Cydalio.Win.OLAP.Source.IBaseDocument AndAlso Not CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile Is Nothing AndAlso CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile.GetType Is GetType(SolutionFile) Then
                         If CType(CType(MyTabPage, Cydalio.Win.OLAP.Source.IBaseDocument).SolutionFile, SolutionFile).FullName = MySolutionFile.FullName Then
                             MyFoundDocument = True
                             Exit For

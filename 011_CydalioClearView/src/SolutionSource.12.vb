@@ -206,6 +206,9 @@ Partial Public Class SolutionSource
             ' to be that node's folder.
             Case oMenuItem.Tag.GetType() Is GetType(SolutionFolder)
                 oTargetFolder = CType(oMenuItem.Tag, SolutionFolder)
+                ' A cut item pasted into its own folder stays as it is.
+                If mvarPPCopyObject.Operation = PPCopyObject.OperationEnum.Cut AndAlso String.Equals(New IO.DirectoryInfo(oTargetFolder.DisplayLocation).FullName, _
+                    IO.Path.GetDirectoryName(If(TypeOf mvarPPCopyObject.Tag Is SolutionFile, CType(mvarPPCopyObject.Tag, SolutionFile).FullName, CType(mvarPPCopyObject.Tag, SolutionFolder).DisplayLocation)), StringComparison.OrdinalIgnoreCase) Then Exit Sub
 
                 ' An exception from AddItem or node creation is caught here, and no message is
                 ' shown.
@@ -248,6 +251,12 @@ Partial Public Class SolutionSource
                             ' Print File
                             Dim oTreeNode As TreeNode
 
+                            ' A cut report that is open is closed first, after telling the user, as Delete does.
+                            If mvarPPCopyObject.Operation = PPCopyObject.OperationEnum.Cut AndAlso CType(Me.Caller, ISolutionClientObjects).IsSolutionFileOpened(CType(mvarPPCopyObject.Tag, SolutionFile)) Then
+                                If MessageBox.Show("The report '" & CType(mvarPPCopyObject.Tag, SolutionFile).Name & "' will be closed." & vbCrLf & "Do you want to continue?", _
+                                                   "Paste", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No Then Exit Sub
+                                CType(Me.Caller, ISolutionClientObjects).OnCloseDocument(CType(mvarPPCopyObject.Tag, SolutionFile))
+                            End If
                             newFile = oTargetFolder.AddItem(CType(mvarPPCopyObject.Tag, SolutionFile), Nothing)
                             If newFile IsNot Nothing Then
                                 ' Print File

@@ -258,6 +258,17 @@ Public Class SolutionsExplorerTests
             MyRecent.PerformClick()
             Assert.Equal(MyCount + 1, MyTabs.TabPages.Count)
             Assert.Equal(MyPath, mvarWindow.CurrentDocument.SolutionFile.FullName.Replace("\", "/"))
+
+            ' Cut and pasted into its own folder, the report stays as it is; pasted into another while it is open, it is
+            ' closed first (the user told, as Delete tells), so nothing writes it back to its old place.
+            ClickMenu(Node(MyName, "Reports", "Saved"), "Cut")
+            ClickMenu(Node(MyName, "Reports"), "Paste")
+            Assert.Equal({MyPath}, Directory.GetFiles(Path.Combine(mvarFolder, "Reports")))
+            AnswerMessage("Yes")
+            ClickMenu(Node(MyName, "Reports", "Sub"), "Paste")
+            Assert.Equal(MyCount, MyTabs.TabPages.Count)
+            Assert.False(File.Exists(MyPath))
+            Assert.Equal({"Saved", "Copy of Saved"}, Texts(Node(MyName, "Reports", "Sub")))
         Finally
             For Each MyWindow As PowerWindow In Application.OpenForms.OfType(Of PowerWindow)().ToList()
                 MyWindow.Dispose()
