@@ -111,6 +111,12 @@ Partial Public Class RepositorySource
         ' Nothing as no parent found.
         Me.mvarFindNode = Nothing
         FindParentNode(MyReportGroup, Me.Nodes)
+        ' That is the node of the group's parent (a top-level group is its own): a subgroup's report goes under the
+        ' subgroup's node among it, loaded first as FindParentNode loads a group's.
+        If Me.mvarFindNode IsNot Nothing AndAlso MyReportGroup.Parent IsNot MyReportGroup Then
+            Me.mvarFindNode = Me.mvarFindNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) TypeOf n.Tag Is ReportGroup AndAlso CType(n.Tag, ReportGroup).ObjectGUID.Equals(MyReportGroup.ObjectGUID))
+            If Me.mvarFindNode IsNot Nothing AndAlso Me.mvarFindNode.Nodes.Count = 1 AndAlso Me.mvarFindNode.Nodes(0).Text.Equals("_node_Dummy_") Then AddReportGroupsAndReports(Me.mvarFindNode)
+        End If
 
         If Me.mvarFindNode IsNot Nothing AndAlso Me.mvarFindNode.Tag IsNot Nothing Then
             myReportFound = False

@@ -94,7 +94,7 @@ Public Class RepositoryTests
     Private Shared Sub PickGroup(ByVal MyDialog As Form, ByVal MyGroupName As String)
         Dim MyTree As TreeView = CType(Member(MyDialog, "tvDataSources"), TreeView)
         MyTree.ExpandAll()
-        Dim MyNode As TreeNode = MyTree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = MyGroupName)
+        Dim MyNode As TreeNode = MyTree.Nodes(0).Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode).Prepend(n)).First(Function(n) n.Text = MyGroupName)
         MyDialog.GetType.GetMethod("Me_NodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyDialog,
             New Object() {MyTree, New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Left, 1, 1, 1)})
         Member(MyDialog, "ButtonOK").PerformClick()
@@ -166,11 +166,12 @@ Public Class RepositoryTests
         Try
             Dim MyServer As TreeNode = Connect("PowerPanels1")
             NewGroup(MyServer, "Published " & mvarName)
+            NewGroup(Find("Published " & mvarName), "Monthly " & mvarName)
             DesignSamplePivot()
             Dim MyCells As String() = Cells()
             OnDialog("FormRepositoryReport", Sub(f)
                                                   Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
-                                                  OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Published " & mvarName))
+                                                  OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Monthly " & mvarName))
                                                   f.BeginInvoke(Sub()
                                                                     Member(f, "btnSelectParent").PerformClick()
                                                                     Member(f, "ButtonOK").PerformClick()
@@ -179,6 +180,8 @@ Public Class RepositoryTests
             Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
             Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
             Assert.Contains("<", CType(MyReport.Tag, Report).Command)
+            ' Published into a subgroup, it shows under the subgroup's node, once.
+            Assert.Equal("Monthly " & mvarName, MyReport.Parent.Text)
             Assert.Single(MyReport.Parent.Nodes.Cast(Of TreeNode), Function(n) n.Text = MyReport.Text)
 
             Member(mvarWindow, "RBCloseAllDocuments").PerformClick()
