@@ -12,6 +12,7 @@ Partial Public Class FormChangeDataSource
         mvarFirstPass = True
         mvarCaller = MyCaller
         mvarSolution = MySolution
+        Me.HsTreeView.TreeView.CheckBoxes = True
         AddHandler Me.HsTreeView.TreeView.AfterCheck, AddressOf tvLocation_AfterCheck
         AddHandler Me.HsTreeView.TreeView.BeforeExpand, AddressOf SolutionSource_BeforeExpand
         AddHandler Me.HsTreeView.TreeView.AfterExpand, AddressOf SolutionSource_AfterExpand

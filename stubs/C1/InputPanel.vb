@@ -740,6 +740,15 @@ Namespace C1.Win.C1InputPanel
                 End If
             End Set
         End Property
+        ' The text is the hosted control's (a hosted text box shows it); the host panel's without one.
+        Public Overrides Property Text As String
+            Get
+                Return If(Control IsNot Nothing, Control.Text, MyBase.Text)
+            End Get
+            Set(value As String)
+                If Control IsNot Nothing Then Control.Text = value Else MyBase.Text = value
+            End Set
+        End Property
         ' The hosted control's size: it fills the host, so this is the host's size.
         Public Property ControlWidth As Integer
             Get

@@ -255,8 +255,9 @@ Public Class CubeRegistrationTests
     End Sub
 
     ''' <summary>
-    ''' A data source's Change Data Source: with a second source picked to replace it, Scan lists the panel of the report
-    ''' saved in this session on it ticked, and Accept rewrites the report onto the second source, which the report executed
+    ''' A data source's Change Data Source: its Find boxes show the source, and with a second source picked to replace it the
+    ''' Replace boxes show that; Scan lists the panel of the report saved in this session on it ticked, its box unticked and
+    ''' ticked again turns Accept off and on, and Accept rewrites the report onto the second source, which the report executed
     ''' from the explorer runs on.
     ''' </summary>
     <Fact>
@@ -279,10 +280,15 @@ Public Class CubeRegistrationTests
             Dim MyAdd As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
             WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyAdd.PerformClick, Sub(d) Assert.True(ConnectCube(d, "SampleCube.xml", mvarSourceName & " 2")))
 
-            Dim MyChange As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) n.Text = mvarSourceName AndAlso TypeOf n.Tag Is DataSource), "Tools", "Change Data Source")
+            Dim MySourceNode As TreeNode = FindNode(Explorer().Nodes, Function(n) n.Text = mvarSourceName AndAlso TypeOf n.Tag Is DataSource)
+            Dim MySource As DataSource = CType(MySourceNode.Tag, DataSource)
+            Dim MyChange As ToolStripMenuItem = ExplorerMenu(MySourceNode, "Tools", "Change Data Source")
             Dim MyTicked As Boolean = False
             WithDialog(Of FormChangeDataSource)(AddressOf MyChange.PerformClick,
                 Sub(d)
+                    ' the Find boxes show the source's server, database and cube; the Replace boxes the second's (the same cube) after Replace
+                    Dim MyBoxes As Func(Of String, String()) = Function(MyGroup) {"Server", "Database", "Cube"}.Select(Function(b) CType(DialogItem(d, "TextBox" & MyGroup & b), HostTextBox).TextBox.Text).ToArray()
+                    Assert.Equal({MySource.ServerName, MySource.DatabaseName, MySource.CubeName}, MyBoxes("Find"))
                     WhenShown(Of Cydalio.Win.Connection.DialogSelectDataSource)(
                         Sub(p)
                             Dim MyList As ListView = CType(Member(p, "lvSelectDataSource"), ListView)
@@ -291,9 +297,18 @@ Public Class CubeRegistrationTests
                             CType(Member(p, "ButtonOK"), RibbonButton).PerformClick()
                         End Sub)
                     CType(DialogItem(d, "ButtonReplaceConnection"), InputButton).PerformClick()
+                    Assert.Equal({MySource.ServerName, MySource.DatabaseName, MySource.CubeName}, MyBoxes("Replace"))
                     CType(DialogItem(d, "ButtonScan"), InputButton).PerformClick()
-                    Dim MyFile As TreeNode = FindNode(CType(Member(d, "HsTreeView"), HostTreeView).TreeView.Nodes, Function(n) n.Text = mvarSourceName)
-                    MyTicked = MyFile.Nodes.Cast(Of TreeNode)().Any(Function(n) n.Checked AndAlso TypeOf n.Tag Is ReportPanelType)
+                    Dim MyTree As TreeView = CType(Member(d, "HsTreeView"), HostTreeView).TreeView
+                    Dim MyFile As TreeNode = FindNode(MyTree.Nodes, Function(n) n.Text = mvarSourceName)
+                    Dim MyPanel As TreeNode = MyFile.Nodes.Cast(Of TreeNode)().FirstOrDefault(Function(n) n.Checked AndAlso TypeOf n.Tag Is ReportPanelType)
+                    MyTicked = MyPanel IsNot Nothing
+                    ' the tree shows check boxes: a click on the panel's unticks it and turns Accept off, another ticks it again
+                    Assert.True(MyTree.CheckBoxes)
+                    For Each MyOn As Boolean In {False, True}
+                        Raise(MyTree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, MyPanel.Bounds.Left + 10 - MyTree.Indent - If(MyTree.ImageList Is Nothing, 0, MyTree.ImageList.ImageSize.Width + 3), MyPanel.Bounds.Top + 2, 0))
+                        Assert.Equal({MyOn, MyOn}, {MyPanel.Checked, StatusButton(d, "ButtonOK").Enabled})
+                    Next
                     StatusButton(d, "ButtonOK").PerformClick()
                 End Sub)
             Assert.True(MyTicked)
