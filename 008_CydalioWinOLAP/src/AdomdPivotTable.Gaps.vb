@@ -12,8 +12,9 @@ Partial Public Class AdomdPivotTable
 
 #Region " Execute "
 
-    ''' <summary>Runs the table's own query: the parser builder's MDX, else the pivot data's.</summary>
+    ''' <summary>Runs the table's own query: the parser builder's MDX, else the pivot data's; with parameters, on their current values (a reopened report's saved ones).</summary>
     Public NotOverridable Overrides Sub ExecuteQuery()
+        If Me.PivotParameters.Count > 0 Then Me.ExecuteParameters() : Exit Sub
         Dim MyMdxCommand As String = Me.TableMdxCommand()
         If Not String.IsNullOrEmpty(MyMdxCommand) Then Me.ExecuteQuery(MyMdxCommand, False)
     End Sub

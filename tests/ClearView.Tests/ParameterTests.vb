@@ -10,7 +10,7 @@ Imports Xunit
 ''' <summary>
 ''' The Parameters tab's Create opens the parameter dialog on the current pivot table: the text picked in its MDX becomes a
 ''' parameter whose value, changed through the tab's "..." button, re-runs the pivot on View Report; the parameter is saved
-''' with the report and comes back when it opens again.
+''' with the report and comes back when it opens again, the table run on its saved value.
 ''' </summary>
 Public Class ParameterTests
     Inherits SampleWindowTests
@@ -113,9 +113,7 @@ Public Class ParameterTests
         Assert.Equal({"Measure", "[Measures].[Sales Amount]", "[Measures].[Quantity]"}, {MyReopened.Name, MyReopened.DefaultValue, MyReopened.CurrentValue})
         ' the parameter strip shows the reopened report's parameter, as after Create
         Assert.Same(MyReopened, ParameterItem("RGParametersList", "...").Tag)
-        Assert.Equal("Sales Amount", Column(1)(0))
-        CType(ParameterItem("RGParametersList", "View Report"), RibbonButton).PerformClick()
-        Wait()
+        ' and the table runs on the saved value, as the strip says
         Assert.Equal({"Quantity", "68", "69", "25"}, Column(1))
     End Sub
 
