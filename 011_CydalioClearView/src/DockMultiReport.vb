@@ -227,6 +227,10 @@ Partial Public Class DockMultiReport
                 Dim NewReportSheet As ReportSheetType = mySheet.GetReportSheet()
 
                 If Not NewReportSheet Is Nothing Then
+                    ' The copy's panels are panels of their own: Save finds each sheet's panel in the file by its ID.
+                    For Each MyPanelType As ReportPanelType In NewReportSheet.ReportGroupTypes.SelectMany(Function(g) g.ReportPanelTypes)
+                        MyPanelType.ID = Nothing : MyPanelType.PanelID = Nothing
+                    Next
                     ' The new sheet takes the current sheet as it is now, its Name and Text.
                     Dim NewSheet As New SheetSource(Me, NewReportSheet)
                     NewSheet.Name = NewReportSheet.Text

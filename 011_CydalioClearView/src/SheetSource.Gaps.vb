@@ -40,7 +40,7 @@ Partial Public Class SheetSource
                 Dim MyTable As Cydalio.Win.OLAP.PivotTable = CType(MyContent, Cydalio.Win.OLAP.PivotTable)
                 MyType = Cydalio.Solutions.QueryTypeEnum.MDXQuery : MyDataSource = MyTable.QueryDataSource
                 If MyTable.ParserBuilder IsNot Nothing Then
-                    MyQuery = MyTable.ParserBuilder.Clone(False)
+                    MyQuery = MyTable.ParserBuilder.Clone(True)
                 ElseIf MyTable.PivotData IsNot Nothing Then
                     MyQuery = MyTable.PivotData.Clone()
                 End If

@@ -31,7 +31,7 @@ Public Class DashboardTests
         PasteIntoDashboard()
         Assert.Equal(Filled, Contents(mvarWindow.CurrentSheet))
         Click("RBDuplicateSheet")
-        Dim MySheets As List(Of Cydalio.Win.OLAP.Source.CVReportSheet) = CType(mvarWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)().ToList()
+        Dim MySheets As List(Of Cydalio.Win.OLAP.Source.CVReportSheet) = Sheets()
         Assert.Equal(2, MySheets.Count)
         Assert.Same(MySheets(1), mvarWindow.CurrentSheet)
         Assert.Equal(MySheets(0).Text, MySheets(1).Text)
@@ -89,10 +89,11 @@ Public Class DashboardTests
         Assert.Equal({"Panel 1:", "Panel 2:", "Panel 3:", "Panel 4:"}, Contents(mvarWindow.CurrentSheet))
     End Sub
 
-    ''' <summary>The web page and report panels of the current sheet: the page's address, the report's server and path.</summary>
-    Private Function WebAndReport() As String()
-        Dim MyPage As Cydalio.Win.OLAP.Source.WebBrowserSource = CType(Panels()(0).Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource)
-        Dim MyReport As Cydalio.Win.OLAP.Source.ReportViewerSource = CType(Panels()(1).Controls(0), Cydalio.Win.OLAP.Source.ReportViewerSource)
+    ''' <summary>The web page and report panels of the sheet (the current one by default): the page's address, the report's server and path.</summary>
+    Private Function WebAndReport(Optional ByVal MySheet As Cydalio.Win.OLAP.Source.CVReportSheet = Nothing) As String()
+        Dim MyPanels As List(Of SmartPanel) = If(MySheet Is Nothing, Panels(), MySheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().SelectMany(Function(v) v.SmartPanels.Cast(Of SmartPanel)()).ToList())
+        Dim MyPage As Cydalio.Win.OLAP.Source.WebBrowserSource = CType(MyPanels(0).Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource)
+        Dim MyReport As Cydalio.Win.OLAP.Source.ReportViewerSource = CType(MyPanels(1).Controls(0), Cydalio.Win.OLAP.Source.ReportViewerSource)
         Return {MyPage.NavigatedUrl, MyReport.ServerUrl, MyReport.Path}
     End Function
 
@@ -114,7 +115,17 @@ Public Class DashboardTests
         Click("RBDuplicateSheet")
         Assert.Equal(MyKept, WebAndReport())
 
-        Dim MyName As String = "Web " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        SaveAndReopen(Sub() Assert.Equal({MyKept, MyKept}, Sheets().Select(Function(s) WebAndReport(s))))
+    End Sub
+
+    ''' <summary>The sheets of the current document, in order.</summary>
+    Private Function Sheets() As List(Of Cydalio.Win.OLAP.Source.CVReportSheet)
+        Return CType(mvarWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)().ToList()
+    End Function
+
+    ''' <summary>Saves the document with the Save dialog into the solution's folder, closes it and executes its file from the explorer; MyCheck runs on it reopened.</summary>
+    Private Sub SaveAndReopen(ByVal MyCheck As Action)
+        Dim MyName As String = "Saved " & Guid.NewGuid.ToString("N").Substring(0, 8)
         WithDialog(Of Cydalio.ClearView.DialogSave)(Sub() Click("RBSave"), Sub(d)
                                                                                 DialogItem(d, "txtName").Text = MyName
                                                                                 Dim MyTree As TreeView = FindAll(Of TreeView)(d).Single()
@@ -127,10 +138,33 @@ Public Class DashboardTests
             ExplorerMenu(FindNode(Explorer().Nodes, Function(n) n.Tag Is MyFile), "Execute").PerformClick()
             Wait()
             Assert.Equal(MyName, CType(mvarWindow.CurrentDocument, Control).Text)
-            Assert.Equal(MyKept, WebAndReport())
+            MyCheck()
         Finally
             IO.File.Delete(MyFile.FullName)
         End Try
+    End Sub
+
+    ''' <summary>The cells of each sheet's first panel, a pivot table.</summary>
+    Private Shared Function SheetCells(ByVal MySheets As IEnumerable(Of Cydalio.Win.OLAP.Source.CVReportSheet)) As String()()
+        Return MySheets.Select(Function(s) Cells(CType(s.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().First().SmartPanels(0).Controls(0), Cydalio.Win.OLAP.PivotTable))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub DuplicateSheetAndNewWindowShowTheDesignedPivot()
+        DesignSamplePivot()
+        Dim MyCells As String() = Cells(mvarWindow.PivotTable)
+        Assert.Contains("Bikes", MyCells)
+        Click("RBDuplicateSheet")
+        Assert.Equal({MyCells, MyCells}, SheetCells(Sheets()))
+        Click("RSBNewWindow")
+        Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
+        Try
+            Assert.Equal({MyCells, MyCells}, SheetCells(CType(MyWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)()))
+        Finally
+            MyWindow.Close()
+        End Try
+        SaveAndReopen(Sub() Assert.Equal({MyCells, MyCells}, SheetCells(Sheets())))
+        Unregister()
     End Sub
 
 End Class
