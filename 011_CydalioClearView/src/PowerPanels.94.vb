@@ -153,8 +153,10 @@ Partial Public Class PowerPanels
                 SetPanelProgress("Executing query...", True)
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCompleted
                 SetPanelProgress(String.Empty, False)
-                ' The segmentation tab follows the control whose query has completed.
+                ' The segmentation tab follows the control whose query has completed, and its segmentation runs on the
+                ' result: the panel draws its segments.
                 Me.InitialiseRibbon()
+                If MySender.SAData IsNot Nothing Then MySender.RunSegmentation(MySender.SAData.Segmentation)
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelling
                 SetPanelProgress("Cancelling query...", True)
             Case Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCancelled

@@ -69,6 +69,8 @@ Public Class SegmentationDesignerTests
 
         Assert.Equal({False, True}, MyOkStates.ToArray())
         Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegments)
+        ' The panel draws its own segmentation, run on the result without a click on the tab's measure button.
+        Assert.Equal({"Bikes", "Accessories", "Clothing"}, mvarWindow.SegmentationControl.SAData.Segmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption))
     End Sub
 
     ''' <summary>A member added to the filter list slices the segmentation: the categories' sales of 2024 only.</summary>
