@@ -2916,6 +2916,7 @@ Partial Class PowerPanels
         AddHandler Me.RBCloseAllDocuments.Click, AddressOf Me.OnRBCloseAllDocuments
         AddHandler Me.RBAppExit.Click, AddressOf Me.OnRBApplicationExit
         AddHandler Me.RSBNewDashboard.Click, AddressOf Me.OnRSBNewDashboard
+        AddHandler Me.RSBNewDashboard1.Click, AddressOf Me.OnRSBNewDashboard
         AddHandler Me.RBNewAnalysisSegmentation.Click, AddressOf Me.OnRBNewAnalysisSegmentation
         AddHandler Me.RBNewAnalysisRank.Click, AddressOf Me.OnRBNewAnalysisRank
         AddHandler Me.RBNewReportOlap.Click, AddressOf Me.OnRBNewReportOlap

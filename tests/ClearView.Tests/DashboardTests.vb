@@ -65,7 +65,8 @@ Public Class DashboardTests
     <Fact>
     Public Sub RenamePanelRenamesThePickedPanel()
         mvarWindow.Show()
-        Click("RSBNewDashboard")
+        ' The face of the Home tab's New Dashboard (the New group's) opens the 1X2 dashboard, as File > New's does.
+        Click("RSBNewDashboard1")
         ClickHeader(Panels()(1), MouseButtons.Left)
         Dim MyOldName As String = Nothing
         WithDialog(Of Cydalio.ClearView.DialogRename)(Sub() Click("RBRenamePanel"), Sub(d)
