@@ -87,6 +87,54 @@ Partial Public Class AdomdPivotTable
         Me.OnPropertyChanged(Me, PivotTableEvents.Exception_Added, MyPivotMeasure)
     End Sub
 
+    ''' <summary>
+    ''' Exceptions Edit: the exceptions dialog shows the exception's settings; once accepted its cells lose their marks
+    ''' and are marked again by its changed rule, as .7.Other's edit did.
+    ''' </summary>
+    Private Sub EditException(ByVal MyException As PivotException)
+        If MyException Is Nothing OrElse Me.PivotMeasures Is Nothing Then Exit Sub
+        Dim MyPivotMeasure As PivotMeasure = Me.PivotMeasures(MyException.MeasureName)
+        If MyPivotMeasure Is Nothing Then Exit Sub
+        Using MyDialog As New Cydalio.Win.OLAP.Source.DialogExceptions(MyPivotMeasure, MyException, Me.ColorSchema)
+            MyDialog.ShowDialog(Me)
+            If Not MyDialog.DialogOk OrElse MyDialog.PivotException Is Nothing Then Exit Sub
+        End Using
+        Me.BeginUpdate()
+        Me.ClearExceptionCells(MyException)
+        Me.DisplayExceptions(MyPivotMeasure, MyException)
+        Me.EndUpdate()
+        Me.OnPropertyChanged(Me, PivotTableEvents.Exception_Edited, MyException)
+    End Sub
+
+    ''' <summary>
+    ''' Exceptions Remove: the exception (given a measure, each of its exceptions) leaves its measure and its cells lose
+    ''' their marks; the measure's other exceptions mark their cells again, as .5's RemoveException and .7.Other's did.
+    ''' </summary>
+    Private Sub RemoveException(ByVal MyObject As Object)
+        Dim MyPivotMeasure As PivotMeasure = TryCast(MyObject, PivotMeasure)
+        If TypeOf MyObject Is PivotException AndAlso Me.PivotMeasures IsNot Nothing Then MyPivotMeasure = Me.PivotMeasures(CType(MyObject, PivotException).MeasureName)
+        If MyPivotMeasure Is Nothing OrElse MyPivotMeasure.PivotExceptions Is Nothing Then Exit Sub
+        Dim MyExceptions As New List(Of PivotException)(MyPivotMeasure.PivotExceptions.Where(Function(e) MyObject Is MyPivotMeasure OrElse e Is MyObject))
+        Me.BeginUpdate()
+        For Each MyException As PivotException In MyExceptions
+            Me.ClearExceptionCells(MyException)
+            MyPivotMeasure.PivotExceptions.Remove(MyException)
+        Next
+        For Each MyException As PivotException In MyPivotMeasure.PivotExceptions
+            Me.DisplayExceptions(MyPivotMeasure, MyException)
+        Next
+        Me.EndUpdate()
+        Me.OnPropertyChanged(Me, PivotTableEvents.Exception_Removed, MyPivotMeasure)
+    End Sub
+
+    ''' <summary>The exception's marked cells take the data cells' style again (DisplayResults' DataStyle) and it holds no cells.</summary>
+    Private Sub ClearExceptionCells(ByVal MyException As PivotException)
+        For Each MyCell As IExceptionCell In MyException.ExceptionCells
+            If MyCell.Row < Me.Rows.Count AndAlso MyCell.Column < Me.Cols.Count Then Me.SetCellStyle(MyCell.Row, MyCell.Column, Me.Styles("DataStyle"))
+        Next
+        MyException.ExceptionCells.Clear()
+    End Sub
+
     ''' <summary>The grid style of an exception's highlight, with the exception's font and colours where it has them.</summary>
     Private Function GetExceptionStyle(ByVal MyName As String, ByVal MyFont As Object, ByVal MyForeColor As Object, ByVal MyBackColor As Object) As CellStyle
         Dim MyStyle As CellStyle = Me.Styles.Add(MyName)

@@ -631,6 +631,10 @@ Partial Public Class AdomdPivotTable
                 ' A measure opens the exceptions dialog; a ready exception joins the measure it names.
                 If TypeOf MyObject Is Cydalio.Olap.Data.PivotException AndAlso Me.PivotMeasures IsNot Nothing Then Me.AddException(Me.PivotMeasures(CType(MyObject, Cydalio.Olap.Data.PivotException).MeasureName), CType(MyObject, Cydalio.Olap.Data.PivotException))
                 Me.CreateException(TryCast(MyObject, Cydalio.Olap.Data.PivotMeasure))
+            Case PivotTableOperations.Exception_Edit
+                Me.EditException(TryCast(MyObject, Cydalio.Olap.Data.PivotException))
+            Case PivotTableOperations.Exception_Remove
+                Me.RemoveException(MyObject)
             Case PivotTableOperations.CalculatedMember_Create, PivotTableOperations.CalculatedMember_Edit, PivotTableOperations.CalculatedMember_Remove
                 Me.DoCalculatedMemberOperation(MyOperation, MyObject)
             Case PivotTableOperations.CalculatedSet_Create, PivotTableOperations.CalculatedSet_Edit, PivotTableOperations.CalculatedSet_Remove

@@ -1,47 +1,8 @@
-' Left out (README): members called by nothing that builds (the exception edit, remove and view buttons are made only by the left-out InitialiseConditionalMenus pieces) and resting on names of another design; moved line for line from PowerPanels.3.vb.
+' Left out (README): members called by nothing that builds and resting on names of another design (DV, DialogSelectPivotMeasure's Initialize and Start, ExplorersManagerV2012); moved line for line from PowerPanels.3.vb. The exception edit, remove and view handlers stand in PowerPanels.3.vb again, on the built window's names.
 Imports Cydalio.Olap.Data
 Imports Cydalio.Win.OLAP
 
 Partial Public Class PowerPanels
-
-	Private Sub OnEditException(ByVal MySender As Object, ByVal e As EventArgs)
-		If MySender Is Nothing Then Return
-		' Only an exact RibbonButton sender is handled; a derived button type returns here.
-		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
-		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
-		If Item.Tag Is Nothing Then Return
-		If Me.DV Is Nothing Then Return
-		If Item.Tag.GetType Is GetType(PivotException) Then
-			Me.DV.TableOperation(PivotTableOperations.EditException, Item.Tag)
-		ElseIf Item.Tag.GetType Is GetType(PivotMeasure) Then
-			Me.RBMeasures_SelectedItemChanged(CType(Item.Tag, PivotMeasure))
-		End If
-	End Sub
-
-	Private Sub OnRemoveException(ByVal MySender As Object, ByVal e As EventArgs)
-		If MySender Is Nothing Then Return
-		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
-		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
-		If Item.Tag Is Nothing Then Return
-		If Me.DV Is Nothing Then Return
-		If Item.Tag.GetType Is GetType(PivotException) Then
-			Me.DV.TableOperation(PivotTableOperations.RemoveException, Item.Tag)
-		ElseIf Item.Tag.GetType Is GetType(PivotMeasure) Then
-			Me.DV.TableOperation(PivotTableOperations.RemoveException, Item.Tag)
-		End If
-	End Sub
-
-	Private Sub OnViewException(ByVal MySender As Object, ByVal e As EventArgs)
-		If MySender Is Nothing Then Return
-		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
-		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
-		If Item.Tag Is Nothing Then Return
-		If Me.DV Is Nothing Then Return
-		If Item.Tag.GetType IsNot GetType(PivotException) Then Return
-		' The explorer is shown and activated before its grid is asked to show the exception.
-		Me.OnRBExplorerConditional(Nothing, EventArgs.Empty)
-		Me.ConditionalExplorer.ConditionalGrid.ShowException(Me.DV, CType(Item.Tag, PivotException))
-	End Sub
 
 	Private Sub OnExceptionSelectedMeasure(ByVal MySender As Object, ByVal e As EventArgs)
 		' A Nothing DV gives a Nothing table and the handler returns.

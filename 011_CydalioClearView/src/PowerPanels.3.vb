@@ -72,4 +72,43 @@ Partial Public Class PowerPanels
 	End Sub
 
 
+	Private Sub OnEditException(ByVal MySender As Object, ByVal e As EventArgs)
+		If MySender Is Nothing Then Return
+		' Only an exact RibbonButton sender is handled; a derived button type returns here.
+		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
+		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
+		If Item.Tag Is Nothing Then Return
+		If Me.PivotTable Is Nothing Then Return
+		If Item.Tag.GetType Is GetType(PivotException) Then
+			Me.PivotTable.DoThisOperation(PivotTableOperations.Exception_Edit, Item.Tag)
+		ElseIf Item.Tag.GetType Is GetType(PivotMeasure) Then
+			Me.InitialiseConditionalMenus(CType(Item.Tag, PivotMeasure))
+		End If
+	End Sub
+
+	Private Sub OnRemoveException(ByVal MySender As Object, ByVal e As EventArgs)
+		If MySender Is Nothing Then Return
+		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
+		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
+		If Item.Tag Is Nothing Then Return
+		If Me.PivotTable Is Nothing Then Return
+		If Item.Tag.GetType Is GetType(PivotException) Then
+			Me.PivotTable.DoThisOperation(PivotTableOperations.Exception_Remove, Item.Tag)
+		ElseIf Item.Tag.GetType Is GetType(PivotMeasure) Then
+			Me.PivotTable.DoThisOperation(PivotTableOperations.Exception_Remove, Item.Tag)
+		End If
+	End Sub
+
+	Private Sub OnViewException(ByVal MySender As Object, ByVal e As EventArgs)
+		If MySender Is Nothing Then Return
+		If MySender.GetType IsNot GetType(C1.Win.C1Ribbon.RibbonButton) Then Return
+		Dim Item As C1.Win.C1Ribbon.RibbonButton = CType(MySender, C1.Win.C1Ribbon.RibbonButton)
+		If Item.Tag Is Nothing Then Return
+		If Me.PivotTable Is Nothing Then Return
+		If Item.Tag.GetType IsNot GetType(PivotException) Then Return
+		' The explorer is shown and activated before its grid is asked to show the exception.
+		Me.ShowExplorer(Me.ConditionalExplorer)
+		Me.ConditionalExplorer.ExceptionSource.Initialise(Me.PivotTable, CType(Item.Tag, PivotException))
+	End Sub
+
 End Class

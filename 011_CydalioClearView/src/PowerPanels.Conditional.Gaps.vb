@@ -62,6 +62,53 @@ Partial Public Class PowerPanels
     End Sub
 
     ''' <summary>
+    ''' The Conditional Measure split button lists each measure of the table with exceptions, an Edit (its exceptions in the
+    ''' Exceptions menus) and a Remove (all of them) under it, and Exceptions Edit, Remove and View list the selected cell's
+    ''' measure's exceptions; PowerPanels.vb's InitialiseConditionalMenus(PivotTable), left out, hides the Format group's
+    ''' Remove and reads members no part holds (InitialiseFormatMenus, IsImageMeasure, IsRankMeasure).
+    ''' </summary>
+    Private Sub InitialiseExceptionMenus()
+        Me.RSBConditionalMeasure.Items.Clear()
+        Me.RSBConditionalMeasure.Text = "(none)"
+        If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotMeasures IsNot Nothing Then
+            For Each MyMeasure As PivotMeasure In Me.PivotTable.PivotMeasures
+                If Not MyMeasure.IsExceptionDefined Then Continue For
+                Me.RSBConditionalMeasure.Text = If(Len(MyMeasure.Caption) > 20, MyMeasure.Caption.Substring(0, 20) & "...", MyMeasure.Caption)
+                If Me.RSBConditionalMeasure.Items.Count = 0 Then Me.RSBConditionalMeasure.Items.Add(New C1.Win.C1Ribbon.RibbonLabel("Remove/Edit"))
+                Dim MyMenu As New C1.Win.C1Ribbon.RibbonMenu() With {.Text = MyMeasure.Caption}
+                MyMenu.Items.Add(Me.NewExceptionButton("Edit", MyMeasure, AddressOf OnEditException))
+                MyMenu.Items.Add(Me.NewExceptionButton("Remove", MyMeasure, AddressOf OnRemoveException))
+                Me.RSBConditionalMeasure.Items.Add(MyMenu)
+            Next
+        End If
+        Me.InitialiseConditionalMenus(Me.SelectedConditionalMeasure())
+    End Sub
+
+    ''' <summary>
+    ''' Exceptions Edit, Remove and View list the measure's exceptions, a button each tagged with it (PowerPanels.4.vb's, left
+    ''' out, also sets format, data bar and icon set items of another design); each menu is enabled while it lists any.
+    ''' </summary>
+    Private Sub InitialiseConditionalMenus(ByVal MyPivotMeasure As PivotMeasure)
+        For Each MyMenu As C1.Win.C1Ribbon.RibbonMenu In {Me.RMExceptionsEdit, Me.RMExceptionsRemove, Me.RMExceptionsView}
+            MyMenu.Items.Clear()
+            If MyPivotMeasure IsNot Nothing AndAlso MyPivotMeasure.PivotExceptions IsNot Nothing Then
+                For Each MyException As PivotException In MyPivotMeasure.PivotExceptions
+                    MyMenu.Items.Add(Me.NewExceptionButton(MyException.Name, MyException, If(MyMenu Is Me.RMExceptionsEdit, New EventHandler(AddressOf OnEditException), If(MyMenu Is Me.RMExceptionsRemove, New EventHandler(AddressOf OnRemoveException), New EventHandler(AddressOf OnViewException)))))
+                Next
+            End If
+            MyMenu.Enabled = MyMenu.Items.Count > 0
+        Next
+    End Sub
+
+    ''' <summary>An exception menu's button: its handler finds the exception or measure it acts on through Tag.</summary>
+    Private Function NewExceptionButton(ByVal MyText As String, ByVal MyTag As Object, ByVal MyHandler As EventHandler) As C1.Win.C1Ribbon.RibbonButton
+        Dim MyButton As New C1.Win.C1Ribbon.RibbonButton(MyText)
+        MyButton.Tag = MyTag
+        AddHandler MyButton.Click, MyHandler
+        Return MyButton
+    End Function
+
+    ''' <summary>
     ''' None, Series and Set give the selected measure's cells the icon of their value's band in their column or in the
     ''' whole set, or none; View opens the measure's icon set rules (DialogIconSetRules), as PowerWindow's did.
     ''' </summary>

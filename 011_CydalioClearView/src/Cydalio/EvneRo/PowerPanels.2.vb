@@ -554,6 +554,10 @@ Namespace Global.Cydalio.ClearView
 
                 Case PivotTableEvents.SingleCellSelected, PivotTableEvents.CellDoubleClicked
                     OnTableCellSelected(MyData)
+                    InitialiseExceptionMenus()
+
+                Case PivotTableEvents.Exception_Added, PivotTableEvents.Exception_Edited, PivotTableEvents.Exception_Removed
+                    InitialiseExceptionMenus()
 
                 ' All three events open the measure for exploration. The check needs the sender's
                 ' measure collection to exist but does not require the measure to be in it.

@@ -1,4 +1,4 @@
-' Left out: the edit constructor New(measure, exception, scheme) and the value inputs of another dialog model (TxtValue/TxtValue2, LocalizeStrings, Lbl* labels); nothing that builds edits an exception (the ribbon's edit is left out in 011).
+' Left out: the edit constructor New(measure, exception, scheme) and the value inputs of another dialog model (TxtValue/TxtValue2, LocalizeStrings, Lbl* labels); the ribbon's Exceptions Edit opens the edit constructor written over this dialog's controls in DialogExceptions.Gaps.vb.
 Imports Cydalio.Win.OLAP.Controls
 Imports Cydalio.Olap.Data
 Imports Cydalio.Common

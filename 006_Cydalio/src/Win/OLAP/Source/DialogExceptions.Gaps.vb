@@ -41,6 +41,31 @@ Namespace Win.OLAP.Source
         End Sub
 
         ''' <summary>
+        ''' An exception of the measure to edit (the ribbon's Exceptions Edit, .4.Other's constructor over this dialog's
+        ''' controls): it shows the exception's name, operator, values, empty-cell option and highlights, and gives the same
+        ''' exception back changed.
+        ''' </summary>
+        Public Sub New(ByVal MyPivotMeasure As PivotMeasure, ByVal MyException As PivotException, ByVal myColorSchema As Cydalio.Common.Constants.ColorSchemaEnum)
+            Me.New(MyPivotMeasure, myColorSchema)
+            mvarException = MyException
+            Me.txtExceptionName.Text = MyException.Name
+            For Each MyButton As C1.Win.C1InputPanel.InputRadioButton In {RBGreater, RBLess, RBGreaterEqual, RBEqual, RBNotEqual, RBLessEqual, RBBetween, RBOutside, RBTop, RBTopPercent, RBBottom, RBBottomPercent, RBAboveAverage, RBBelowAverage}
+                MyButton.Checked = True
+                If Me.Connector = MyException.Connector Then Exit For
+            Next
+            If IsNumeric(MyException.Value) Then Me.C1Value.Value = CDec(MyException.Value)
+            If IsNumeric(MyException.Value2) Then Me.C1Value2.Value = CDec(MyException.Value2)
+            Me.chkExcludeEmptyCells.Checked = MyException.ExcludeEmptyCells
+            If TypeOf MyException.Font Is Font Then Me.txtMinimumFont.Font = CType(MyException.Font, Font)
+            If TypeOf MyException.BackColor Is Color Then Me.txtMinimumBackColor.BackColor = CType(MyException.BackColor, Color)
+            If TypeOf MyException.ForeColor Is Color Then Me.txtMinimumForeColor.BackColor = CType(MyException.ForeColor, Color)
+            If TypeOf MyException.Font2 Is Font Then Me.txtMaximumFont.Font = CType(MyException.Font2, Font)
+            If TypeOf MyException.BackColor2 Is Color Then Me.txtMaximumBackColor.BackColor = CType(MyException.BackColor2, Color)
+            If TypeOf MyException.ForeColor2 Is Color Then Me.txtMaximumForeColor.BackColor = CType(MyException.ForeColor2, Color)
+            Me.SetChanged()
+        End Sub
+
+        ''' <summary>
         ''' The exception the dialog gives (a new one of its measure the first time): its name, operator,
         ''' values and empty-cell option, and the first and second highlight as their previews show them.
         ''' </summary>
@@ -72,14 +97,14 @@ Namespace Win.OLAP.Source
             Me.txtPreviewMaximum.ForeColor = Me.txtMaximumForeColor.BackColor
         End Sub
 
-        ''' <summary>OK needs a name no other exception of the measure has; the dialog then closes accepted.</summary>
+        ''' <summary>OK needs a name no other exception of the measure has (an edited one may keep its own); the dialog then closes accepted.</summary>
         Private Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs)
             Dim MyName As String = Me.txtExceptionName.Text.Trim()
             If String.IsNullOrEmpty(MyName) Then
                 MessageBox.Show("Exception name cannot be empty", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
-            If Not mvarPivotMeasure.PivotExceptions.IsValidName(MyName) Then
+            If Not mvarPivotMeasure.PivotExceptions.IsValidName(MyName) AndAlso (mvarException Is Nothing OrElse MyName <> mvarException.Name) Then
                 MessageBox.Show("Exception name already defined", "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
