@@ -139,7 +139,7 @@ Partial Public Class PowerPanels
                                                                 ' constructor throw, and the Catch below swallows
                                                                 ' that.
                                                                 bm = New Bitmap(segButtonControl.Width, segButtonControl.Height)
-                                                                segButtonControl.DrawToBitmap(bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
+                                                                DrawControlToBitmap(segButtonControl, bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
                                                                 imgAlign = New C1.C1Preview.ImageAlign
                                                                 imgAlign.BestFit = True
                                                                 imgAlign.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center

@@ -40,7 +40,7 @@ Partial Public Class PowerPanels
                 ' A zero width or height makes the Bitmap constructor throw, and the outer Catch
                 ' then ends printing without a preview.
                 imgLogo = New Bitmap(myControl.Width, myControl.Height)
-                myControl.DrawToBitmap(imgLogo, New Rectangle(0, 0, myControl.Width, myControl.Height))
+                DrawControlToBitmap(myControl, imgLogo, New Rectangle(0, 0, myControl.Width, myControl.Height))
                 Dim imgAlignment As New ImageAlign
                 ' BestFit with KeepAspectRatio scales the capture to fit the page without
                 ' distortion, so a 1600x800 capture on an 800-unit-wide body prints at 800x400.

@@ -196,7 +196,7 @@ Partial Public Class PowerPanels
                                                 ' data. A zero width or height makes the Bitmap
                                                 ' constructor throw, which is caught below.
                                                 Dim ssc_bmp As New System.Drawing.Bitmap(ssc.Width, ssc.Height)
-                                                ssc.DrawToBitmap(ssc_bmp, New System.Drawing.Rectangle(0, 0, ssc.Width, ssc.Height))
+                                                DrawControlToBitmap(ssc, ssc_bmp, New System.Drawing.Rectangle(0, 0, ssc.Width, ssc.Height))
 
                                                 Dim alignSSC As New C1.C1Preview.ImageAlign
                                                 ' BestFit with KeepAspectRatio scales the capture
@@ -302,7 +302,7 @@ Partial Public Class PowerPanels
                                             cpd.PageUnit = CType(5, C1.C1Preview.UnitTypeEnum)
                                             cpd.StartDoc()
                                             Dim ssc_bmp As New System.Drawing.Bitmap(ssc.Width, ssc.Height)
-                                            ssc.DrawToBitmap(ssc_bmp, New System.Drawing.Rectangle(0, 0, ssc.Width, ssc.Height))
+                                            DrawControlToBitmap(ssc, ssc_bmp, New System.Drawing.Rectangle(0, 0, ssc.Width, ssc.Height))
 
                                             Dim alignSSC As New C1.C1Preview.ImageAlign
                                             alignSSC.BestFit = True

@@ -186,7 +186,7 @@ Partial Public Class PowerPanels
                                                             ' live content. For example, an 800 x 600 pixel
                                                             ' control gives an 800 x 600 bitmap.
                                                             Dim img As New Bitmap(segmentationControl.Width, segmentationControl.Height)
-                                                            segmentationControl.DrawToBitmap(img, New Rectangle(0, 0, segmentationControl.Width, segmentationControl.Height))
+                                                            DrawControlToBitmap(segmentationControl, img, New Rectangle(0, 0, segmentationControl.Width, segmentationControl.Height))
                                                             Dim align As C1.C1Preview.ImageAlign = New C1.C1Preview.ImageAlign
                                                             ' BestFit with KeepAspectRatio scales the bitmap to
                                                             ' the page area given by "100%", "100%" without

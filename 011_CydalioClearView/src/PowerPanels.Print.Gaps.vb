@@ -1,6 +1,6 @@
 ' Plain versions of what the Page Layout tab's builder (PreparePageLayoutMenus, PowerPanels.66.vb) reads and no file
 ' holds: the icons of its alignment, font style and colour buttons (the icons the comment editors load by name), the
-' margin a box shows and the progress text it ends with.
+' margin a box shows and the progress text it ends with; and the picture the print paths take of a control.
 Partial Public Class PowerPanels
 
     Private Shared Function ManifestIcon(ByVal MyName As String) As Icon
@@ -56,6 +56,24 @@ Partial Public Class PowerPanels
     Private Function ConvertMargin(ByVal MyMargin As Integer) As Decimal
         Return FromPrinterUnits(MyMargin)
     End Function
+
+    ''' <summary>
+    ''' Draws a control into a picture with its visible children, each at its place: Mono's Control.DrawToBitmap paints
+    ''' the control alone.
+    ''' </summary>
+    Private Shared Sub DrawControlToBitmap(ByVal MyControl As Control, ByVal MyBitmap As Bitmap, ByVal MyBounds As Rectangle)
+        MyControl.DrawToBitmap(MyBitmap, MyBounds)
+        Using MyGraphics As Graphics = Graphics.FromImage(MyBitmap)
+            For i As Integer = MyControl.Controls.Count - 1 To 0 Step -1
+                Dim MyChild As Control = MyControl.Controls(i)
+                If Not MyChild.Visible OrElse MyChild.Width <= 0 OrElse MyChild.Height <= 0 Then Continue For
+                Using MyChildBitmap As New Bitmap(MyChild.Width, MyChild.Height)
+                    DrawControlToBitmap(MyChild, MyChildBitmap, New Rectangle(0, 0, MyChild.Width, MyChild.Height))
+                    MyGraphics.DrawImage(MyChildBitmap, MyBounds.X + MyChild.Left, MyBounds.Y + MyChild.Top, MyChild.Width, MyChild.Height)
+                End Using
+            Next
+        End Using
+    End Sub
 
 End Class
 

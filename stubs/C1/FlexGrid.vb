@@ -2011,7 +2011,7 @@ Namespace C1.Win.C1FlexGrid
                     sf.Alignment = If(IsNumeric(text), StringAlignment.Far, StringAlignment.Near)
                 End If
                 Using b As New SolidBrush(style.ForeColor)
-                    g.DrawString(text, style.Font, b, inner, sf)
+                    C1.C1Preview.PrintedText.DrawText(g, text, style.Font, b, inner, sf)
                 End Using
             End Using
         End Sub

@@ -165,6 +165,27 @@ Namespace C1.C1Preview
         Public Property Padding As Unit
     End Class
 
+    ''' <summary>
+    ''' The text of a printed page. Mono's printer graphics draws no text laid out in a rectangle in its Display unit
+    ''' (hundredths of an inch), places other text as if that unit were points and prints a font a third larger than
+    ''' its size: a printed page's text is laid out in points, at its size.
+    ''' </summary>
+    Friend Module PrintedText
+        <ThreadStatic> Friend Printing As Boolean
+        Friend Sub DrawText(g As Graphics, text As String, font As Font, brush As Brush, r As RectangleF, sf As StringFormat)
+            If Not Printing Then
+                g.DrawString(text, font, brush, r, sf)
+                Return
+            End If
+            Dim unit = g.PageUnit
+            g.PageUnit = GraphicsUnit.Point
+            Using f As New Font(font.FontFamily, font.SizeInPoints * 0.75F, font.Style, GraphicsUnit.Point)
+                g.DrawString(text, f, brush, New RectangleF(r.X * 0.72F, r.Y * 0.72F, r.Width * 0.72F, r.Height * 0.72F), sf)
+            End Using
+            g.PageUnit = unit
+        End Sub
+    End Module
+
     ''' <summary>A horizontal strip of a render object, as tall as Height, drawn at a point with a width.</summary>
     Friend Class Slice
         Public Height As Single
@@ -298,7 +319,7 @@ Namespace C1.C1Preview
             Using sf As New StringFormat()
                 sf.Alignment = If(Style.TextAlignHorz = AlignHorzEnum.Center, StringAlignment.Center, If(Style.TextAlignHorz = AlignHorzEnum.Right OrElse Style.TextAlignHorz = AlignHorzEnum.Far, StringAlignment.Far, StringAlignment.Near))
                 Using b As New SolidBrush(Style.TextColor)
-                    g.DrawString(FillPageFields(Text, DrawnPageNo, DrawnPageCount), Style.Font, b, r, sf)
+                    PrintedText.DrawText(g, FillPageFields(Text, DrawnPageNo, DrawnPageCount), Style.Font, b, r, sf)
                 End Using
             End Using
         End Sub
@@ -321,12 +342,19 @@ Namespace C1.C1Preview
             Me.Image = image
             ImageAlign = align
         End Sub
+        ''' <summary>The height of the body of the page being laid out (hundredths of an inch).</summary>
+        <ThreadStatic> Friend Shared BodyHeight As Single
         Friend Overrides Function OwnSlices(g As Graphics, width As Single) As IEnumerable(Of Slice)
             If Image Is Nothing Then Return Enumerable.Empty(Of Slice)()
             ' the image's own size in hundredths of an inch, at most the width
             Dim w = Math.Min(Me.Width.ToDisplay(width, CSng(Image.Width * 100 / Math.Max(1, Image.HorizontalResolution))), width)
             Dim h = If(Height.UnitType = UnitTypeEnum.Default, w * Image.Height / Math.Max(1, Image.Width), Height.ToDisplay(w * Image.Height / Math.Max(1, Image.Width), 0))
             Dim a = If(ImageAlign, New ImageAlign())
+            ' a best fit picture fits the page's body, keeping its aspect where asked
+            If a.BestFit AndAlso BodyHeight > 0 AndAlso h > BodyHeight Then
+                If a.KeepAspectRatio Then w = w * BodyHeight / h
+                h = BodyHeight
+            End If
             Return {New Slice With {.Height = h, .Owner = Me, .Draw = Sub(gr, r)
                                                                       Dim x = If(a.AlignHorz = ImageAlignHorzEnum.Center, r.Left + (r.Width - w) / 2, If(a.AlignHorz = ImageAlignHorzEnum.Right OrElse a.AlignHorz = ImageAlignHorzEnum.Far, r.Right - w, r.Left))
                                                                       gr.DrawImage(Image, x, r.Top, w, h)
@@ -361,7 +389,8 @@ Namespace C1.C1Preview
             If c Is Nothing OrElse c.Width <= 0 OrElse c.Height <= 0 Then Return Enumerable.Empty(Of Slice)()
             Dim bmp As New Bitmap(c.Width, c.Height)
             c.DrawToBitmap(bmp, New Rectangle(Point.Empty, c.Size))
-            Return New RenderImage(bmp) With {.Width = Me.Width}.OwnSlices(g, width)
+            ' a picture that may not split fits the page's body
+            Return New RenderImage(bmp, New ImageAlign() With {.BestFit = SplitVertBehavior = SplitBehaviorEnum.Never}) With {.Width = Me.Width}.OwnSlices(g, width)
         End Function
     End Class
 
@@ -573,7 +602,9 @@ Namespace C1.C1Preview
                     g.ScaleTransform(0.96F, 0.96F)
                     Dim current As New List(Of Slice)
                     Dim used As Single = 0
-                    Dim all = Body.Slices(g, PageArea(PageLayouts.Default).Width).ToList()
+                    Dim bodyArea = PageArea(PageLayouts.Default)
+                    C1.C1Preview.RenderImage.BodyHeight = bodyArea.Height - HeaderHeight(g, PageLayouts.Default, bodyArea.Width) - FooterHeight(g, PageLayouts.Default, bodyArea.Width)
+                    Dim all = Body.Slices(g, bodyArea.Width).ToList()
                     For i = 0 To all.Count - 1
                         Dim layout = LayoutFor(mPageSlices.Count)
                         Dim area = PageArea(layout)
@@ -625,7 +656,9 @@ Namespace C1.C1Preview
         ''' <summary>Prints one page on the printer's graphics (hundredths of an inch).</summary>
         Protected Overrides Sub OnPrintPage(e As PrintPageEventArgs)
             MyBase.OnPrintPage(e)
+            PrintedText.Printing = True
             DrawPage(e.Graphics, mPrintIndex)
+            PrintedText.Printing = False
             mPrintIndex += 1
             e.HasMorePages = mPrintIndex < mPageSlices.Count
         End Sub

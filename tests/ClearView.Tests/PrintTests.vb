@@ -8,7 +8,8 @@ Imports Xunit
 ''' <summary>
 ''' Printing from the ribbon on the PDF printer that .ci/run sets up (CUPS with cups-pdf, a print lands in ~/PDF): the
 ''' Page Layout tab's margins and orientation reach Page Setup and the printed pages, a dashboard's pages take the orientation
-''' and paper picked there; a report with no printable panel prints nothing.
+''' and paper picked there; a printed page carries its text, Print Document shows a dashboard's panels fitted to the page, and
+''' a pivot's chart prints whole on its page; a report with no printable panel prints nothing.
 ''' </summary>
 Public Class PrintTests
     Inherits DashboardWindowTests
@@ -71,20 +72,44 @@ Public Class PrintTests
         Next
         Assert.NotNull(MyPdf)
         Threading.Thread.Sleep(500)
-        Dim MyText As String = Text.Encoding.ASCII.GetString(File.ReadAllBytes(MyPdf))
+        Dim MyText As String = Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(MyPdf))
         File.Delete(MyPdf)
-        Return MyText
+        Return MyText & ShownText(MyText)
+    End Function
+
+    ''' <summary>The text a PDF's pages show: the strings of each text operator (Tj, TJ) in its deflated content streams.</summary>
+    Private Shared Function ShownText(ByVal MyPdf As String) As String
+        Dim MyShown As New Text.StringBuilder()
+        For Each MyStream As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(MyPdf, "stream\r?\n(.*?)endstream", Text.RegularExpressions.RegexOptions.Singleline)
+            Dim MyContent As String
+            Try
+                Using MyInflater As New IO.Compression.DeflateStream(New MemoryStream(Text.Encoding.GetEncoding(28591).GetBytes(MyStream.Groups(1).Value), 2, MyStream.Groups(1).Length - 2), IO.Compression.CompressionMode.Decompress), MyReader As New StreamReader(MyInflater, Text.Encoding.GetEncoding(28591))
+                    MyContent = MyReader.ReadToEnd()
+                End Using
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is InvalidDataException
+                Continue For
+            End Try
+            For Each MyShow As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(MyContent, "(\[[^\]]*\]|\([^)]*\))\s*T[jJ]")
+                MyShown.AppendLine(String.Concat(Text.RegularExpressions.Regex.Matches(MyShow.Groups(1).Value, "\(([^)]*)\)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value)))
+            Next
+        Next
+        Return MyShown.ToString()
     End Function
 
     <Fact>
     Public Sub PrintPrintsThePreviewedPivotOnThePdfPrinterInLandscape()
         OpenPivotWithLayout()
+        CType(RibbonItem("RTBPrintFooter"), C1.Win.C1Ribbon.RibbonTextBox).Text = "Page &p of &P"
         Dim MyDocument As Drawing.Printing.PrintDocument = Nothing
         Dim MyText As String = PrintToPdf(MyDocument)
         Dim MySettings As C1.C1Preview.C1PageSettings = CType(MyDocument, C1.C1Preview.C1PrintDocument).PageLayouts.Default.PageSettings
         Assert.True(MySettings.Landscape)
         Assert.Equal(30.0, MySettings.LeftMargin.ConvertUnit(C1.C1Preview.UnitTypeEnum.Mm), 0)
         Assert.Matches("/MediaBox \[0 0 84[12] 59[45]\]", MyText)
+        ' the header, a product, the footer's page fields
+        Assert.Contains("Header", MyText)
+        Assert.Contains("Helmet", MyText)
+        Assert.Contains("Page 1 of 1", MyText)
     End Sub
 
     <Fact>
@@ -105,6 +130,70 @@ Public Class PrintTests
         Assert.IsType(Of C1.C1Preview.C1MultiDocument)(MyDocument)
         Assert.NotEmpty(MyPages)
         Assert.All(MyPages, Sub(MyPage) Assert.Equal("/MediaBox [0 0 792 612]", MyPage))
+    End Sub
+
+    ''' <summary>Clicks the ribbon item and gives the pages its preview shows, once shown, and the page's bottom margin (pixels).</summary>
+    Private Function PreviewPages(ByVal MyName As String, ByRef MyMargin As Integer) As List(Of Drawing.Bitmap)
+        Dim MyPages As List(Of Drawing.Bitmap) = Nothing
+        Using MyTimer As New Timer With {.Interval = 200}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyPreview As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Print Preview")
+                                         If MyPreview Is Nothing OrElse MyPages IsNot Nothing Then Return
+                                         MyPages = CType(MyPreview, C1.Win.C1Preview.C1PrintPreviewDialog).PreviewPane.Pages.Cast(Of Drawing.Bitmap)().ToList()
+                                         MyPreview.Close()
+                                     End Sub
+            MyTimer.Start()
+            Click(MyName)
+        End Using
+        Assert.NotNull(MyPages)
+        MyMargin = CInt(mvarWindow.CVPageSettings.Margins.Bottom * 0.96)
+        Return MyPages
+    End Function
+
+    ''' <summary>Whether a page's rows from its bottom margin down are blank (white).</summary>
+    Private Shared Function BottomMarginIsBlank(ByVal MyPage As Drawing.Bitmap, ByVal MyMargin As Integer) As Boolean
+        For y As Integer = MyPage.Height - MyMargin + 2 To MyPage.Height - 1
+            For x As Integer = 0 To MyPage.Width - 1 Step 3
+                If MyPage.GetPixel(x, y).ToArgb() <> Drawing.Color.White.ToArgb() Then Return False
+            Next
+        Next
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub PrintDocumentOfADashboardShowsItsPanelsFittedToTheLandscapePage()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Click("RBCopyPanel")
+        Click("RSBNewDashboard")
+        HeaderMenu(Panels()(0), "MenuPastePanel")
+        HeaderMenu(Panels()(1), "MenuPastePanel")
+        Click("RBLandscape")
+        Dim MyMargin As Integer
+        Dim MyPage As Drawing.Bitmap = PreviewPages("RBPrintDocument", MyMargin).Single()
+        ' the panels' headers and cells in the page's middle: a picture of the grouper alone is one colour
+        Dim MyColours As New HashSet(Of Integer)
+        For y As Integer = MyPage.Height \ 4 To MyPage.Height \ 2 Step 2
+            For x As Integer = 0 To MyPage.Width - 1 Step 2
+                MyColours.Add(MyPage.GetPixel(x, y).ToArgb())
+            Next
+        Next
+        Assert.True(MyColours.Count > 10, MyColours.Count.ToString())
+        Assert.True(BottomMarginIsBlank(MyPage, MyMargin))
+    End Sub
+
+    <Fact>
+    Public Sub PrintOfAPivotGraphShowsTheWholeChartOnItsPage()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        CType(RibbonItem("RSBPivotGraph2D"), C1.Win.C1Ribbon.RibbonSplitButton).Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Wait()
+        Dim MyMargin As Integer
+        Dim MyPages As List(Of Drawing.Bitmap) = PreviewPages("RBPrintPrint", MyMargin)
+        Assert.Equal(2, MyPages.Count)
+        Assert.True(BottomMarginIsBlank(MyPages(1), MyMargin))
     End Sub
 
     <Fact>
