@@ -55,22 +55,33 @@ Partial Public Class AdomdPivotTable
         Try
             For MyResult As Integer = 0 To MyResults.Count - 1
                 Dim MyIndex As Integer = Me.AddShowAsLine(IsColumn, MySide = "Left" OrElse MySide = "Top", MyMode)
-                If MyHeader > 0 Then
-                    If IsColumn Then Me(MyHeader - 1, MyIndex) = MyCaptions(MyResult) Else Me(MyIndex, MyHeader - 1) = MyCaptions(MyResult)
-                End If
-                If MyFamily.StartsWith("Percent") Then
-                    If IsColumn Then Me.Cols(MyIndex).Format = "0.00'%'" Else Me.Rows(MyIndex).Format = "0.00'%'"
-                End If
+                Me.FillShowAsLine(IsColumn, MyIndex, MyCaptions(MyResult), If(MyFamily.StartsWith("Percent"), "0.00'%'", Nothing), MyLines, MyResults(MyResult))
+                If MySparklines Is Nothing Then Continue For
                 For MyPosition As Integer = 0 To MyLines.Count - 1
-                    If MySparklines IsNot Nothing Then Me.SetUserData(If(IsColumn, MyLines(MyPosition), MyIndex), If(IsColumn, MyIndex, MyLines(MyPosition)), New SparkLineData With {.Data = MySparklines(MyPosition)})
-                    Dim MyValue As Double? = MyResults(MyResult)(MyPosition)
-                    If Not MyValue.HasValue Then Continue For
-                    If IsColumn Then Me(MyLines(MyPosition), MyIndex) = MyValue.Value Else Me(MyIndex, MyLines(MyPosition)) = MyValue.Value
+                    Me.SetUserData(If(IsColumn, MyLines(MyPosition), MyIndex), If(IsColumn, MyIndex, MyLines(MyPosition)), New SparkLineData With {.Data = MySparklines(MyPosition)})
                 Next
             Next
         Finally
             Me.EndUpdate()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A calculated line's caption in the last header line, its format (where one is given) and its value beside each
+    ''' data line (none where the value is empty).
+    ''' </summary>
+    Private Sub FillShowAsLine(ByVal IsColumn As Boolean, ByVal MyIndex As Integer, ByVal MyCaption As String, ByVal MyFormat As String, ByVal MyLines As List(Of Integer), ByVal MyValues As List(Of Double?))
+        Dim MyHeader As Integer = If(IsColumn, Me.Rows.Fixed, Me.Cols.Fixed)
+        If MyHeader > 0 Then
+            If IsColumn Then Me(MyHeader - 1, MyIndex) = MyCaption Else Me(MyIndex, MyHeader - 1) = MyCaption
+        End If
+        If MyFormat IsNot Nothing Then
+            If IsColumn Then Me.Cols(MyIndex).Format = MyFormat Else Me.Rows(MyIndex).Format = MyFormat
+        End If
+        For MyPosition As Integer = 0 To MyLines.Count - 1
+            If Not MyValues(MyPosition).HasValue Then Continue For
+            If IsColumn Then Me(MyLines(MyPosition), MyIndex) = MyValues(MyPosition).Value Else Me(MyIndex, MyLines(MyPosition)) = MyValues(MyPosition).Value
+        Next
     End Sub
 
     ''' <summary>Takes the calculated lines of the mode off the grid and out of CalculatedRowCols.</summary>
@@ -120,15 +131,7 @@ Partial Public Class AdomdPivotTable
                 If MyLines.Count = 0 OrElse MySeries.Count = 0 Then Continue For
                 Dim MyValues As List(Of Double?) = MyLines.Select(Function(L) GetSeriesFunction(MyFamily, Me.GetShowAsValues(L, MySeries, IsColumn))).ToList()
                 Dim MyIndex As Integer = Me.AddShowAsLine(IsColumn, MySide = "Left" OrElse MySide = "Top", MyMode, True)
-                Dim MyHeader As Integer = If(IsColumn, Me.Rows.Fixed, Me.Cols.Fixed)
-                If MyHeader > 0 Then
-                    If IsColumn Then Me(MyHeader - 1, MyIndex) = MyFamily Else Me(MyIndex, MyHeader - 1) = MyFamily
-                End If
-                If IsColumn Then Me.Cols(MyIndex).Format = "#,##0.##" Else Me.Rows(MyIndex).Format = "#,##0.##"
-                For MyPosition As Integer = 0 To MyLines.Count - 1
-                    If Not MyValues(MyPosition).HasValue Then Continue For
-                    If IsColumn Then Me(MyLines(MyPosition), MyIndex) = MyValues(MyPosition).Value Else Me(MyIndex, MyLines(MyPosition)) = MyValues(MyPosition).Value
-                Next
+                Me.FillShowAsLine(IsColumn, MyIndex, MyFamily, "#,##0.##", MyLines, MyValues)
             Next
         Finally
             Me.EndUpdate()
