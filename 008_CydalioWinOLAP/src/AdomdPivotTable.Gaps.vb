@@ -220,6 +220,10 @@ Partial Public Class AdomdPivotTable
             Me.Cols.Count = MyHeaderColumns + MyColumnCount
             Me.Rows.Fixed = MyHeaderRows
             Me.Cols.Fixed = MyHeaderColumns
+            ' The new result's lines are all data lines (the grid keeps its lines' user data as it resizes).
+            For Each MyLine As C1.Win.C1FlexGrid.RowCol In Me.Rows.Cast(Of C1.Win.C1FlexGrid.RowCol)().Concat(Me.Cols.Cast(Of C1.Win.C1FlexGrid.RowCol)())
+                If TypeOf MyLine.UserData Is CalculatedRowCol Then MyLine.UserData = Nothing
+            Next
             mvarStartRow = MyHeaderRows
             mvarStartColumn = MyHeaderColumns
             Me.PrepareTableStyles()

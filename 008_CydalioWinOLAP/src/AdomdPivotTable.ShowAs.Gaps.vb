@@ -142,10 +142,6 @@ Partial Public Class AdomdPivotTable
     Private Sub ShowCalculatedRowCols()
         Dim MyModes As List(Of PivotShowMode) = Me.CalculatedRowCols.Select(Function(C) C.PivotShowMode).Distinct().ToList()
         Me.CalculatedRowCols.Clear()
-        ' The new result's lines are all data lines (the grid keeps its lines' user data as it resizes).
-        For Each MyLine As C1.Win.C1FlexGrid.RowCol In Me.Rows.Cast(Of C1.Win.C1FlexGrid.RowCol)().Concat(Me.Cols.Cast(Of C1.Win.C1FlexGrid.RowCol)())
-            If TypeOf MyLine.UserData Is CalculatedRowCol Then MyLine.UserData = Nothing
-        Next
         For Each MyMode As PivotShowMode In MyModes
             Me.OnShowAs(MyMode)
         Next

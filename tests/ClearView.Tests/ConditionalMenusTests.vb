@@ -80,7 +80,8 @@ End Class
 
 ''' <summary>
 ''' What the Conditional Analysis tab gave a measure stays after its pivot runs again with another layout (Pivot Swap Axis,
-''' then the history's Previous): its format and its data bars.
+''' then the history's Previous): its format and its data bars; with Dynamic Sums at the bottom, its format and exception
+''' mark also the data row where the Sums row stood (Filter Out Clothing, then Previous).
 ''' </summary>
 Public Class ConditionalRerunTests
     Inherits CubeWindowTests
@@ -102,6 +103,37 @@ Public Class ConditionalRerunTests
 
             Assert.Equal("92,100", MyTable(MyTable.Rows.Fixed, MyTable.Cols.Fixed))
             Assert.Equal(IconSetAppliesEnum.ISA_Series, MyTable.PivotMeasures.Single(Function(m) m.Caption = "Sales Amount").PivotDataBar.Type)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFormatAndAnExceptionMarkTheRowWhereADynamicSumsRowStood()
+        Try
+            DesignSamplePivot()
+            Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+            Dim MyRow As Integer = MyTable.Rows.Fixed, MyColumn As Integer = MyTable.Cols.Fixed
+            MyTable.Select(MyRow, MyColumn)
+            WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBFormat2").PerformClick()
+            WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBExceptionTop10Items").PerformClick()
+            Dim MySums As RibbonToggleButton = WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBInsertFunctionsBottom").Items.OfType(Of RibbonToggleButton)().Last(Function(b) b.Text = "Sums")
+            MySums.Pressed = True
+            MySums.PerformClick()
+            Dim MyCell As Drawing.Rectangle = MyTable.GetCellRect(MyRow + 2, 0)
+            Dim MyClick As New MouseEventArgs(MouseButtons.Right, 1, MyCell.X + 3, MyCell.Y + 3, 0)
+            Raise(MyTable, "OnMouseMove", MyClick)
+            Raise(MyTable, "OnMouseUp", MyClick)
+            Dim MyMenu As ContextMenuStrip = CType(Member(MyTable, "PopupMenu"), ContextMenuStrip)
+            MyMenu.Close()
+            MyMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Filter Out").DropDownItems(0).PerformClick()
+            Wait()
+            Assert.Equal("Sums", MyTable(MyRow + 2, 0))
+            CType(Member(mvarWindow, "RBHistoryPrevious"), RibbonButton).PerformClick()
+            Wait()
+
+            Dim MyMark As String = MyTable.PivotMeasures.Single(Function(m) m.Caption = "Sales Amount").PivotExceptions.Single().MinName
+            Assert.Equal({"Bikes 92,100 True", "Accessories 1,821 True", "Clothing 1,250 True"}, Enumerable.Range(MyRow, 3).Select(Function(r) MyTable(r, 0) & " " & MyTable(r, MyColumn) & " " & (MyTable.GetCellStyle(r, MyColumn).Name = MyMark)))
         Finally
             Unregister()
         End Try
