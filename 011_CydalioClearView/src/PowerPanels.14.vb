@@ -202,7 +202,7 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' Returns without running when there is no description, no dependent variable, no pivot table,
-    ''' or no measures.
+    ''' or no measures; after a run the distribution explorer (once opened) shows the ranges' cells.
     ''' </summary>
     Friend Sub OnDistributionRun(ByVal MySender As Object, ByVal e As System.EventArgs) Implements Cydalio.Win.OLAP.IDistributionAnalysisEvents.OnDistributionRun
 
@@ -224,6 +224,7 @@ Partial Public Class PowerPanels
         If MyPivotTable.PivotData.PivotMeasures.Count <= 0 Then Exit Sub
 
         MyPivotTable.DoThisOperation(PivotTableOperations.Distribution_Run, MyDistributionAnalysis)
+        Me.DistributionAnalysisChanged(Me, EventArgs.Empty)
 
     End Sub
 

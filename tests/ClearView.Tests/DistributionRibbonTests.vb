@@ -207,6 +207,24 @@ Public Class DistributionRibbonTests
         Assert.Equal(MyAnalysis.Ranges.Select(Function(g) CDbl(g.Cells.Count)).ToArray(), Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
+    ''' <summary>Issue 51: Run with the explorer's Range Data open lists the run's cells there and charts their counts, with no click on Range Data again.</summary>
+    <Fact>
+    Public Sub RunShowsItsCellsInTheOpenExplorer()
+        Me.ExecuteMonthlyQuantities()
+        Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
+        Me.ChooseTheMeasureInItsDialog(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"))
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonButton)(mvarWindow, "RBDistributionShowRangeData").PerformClick()
+        Dim MyData As C1.Win.C1FlexGrid.C1FlexGrid = FindAll(Of C1.Win.C1FlexGrid.C1FlexGrid)(mvarWindow.DistributionExplorer).Single(Function(g) g.Name = "GridRangeAnalysis")
+        Assert.Equal(MyData.Rows.Fixed, MyData.Rows.Count)
+
+        MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
+
+        Assert.Equal(24, Enumerable.Range(MyData.Rows.Fixed, MyData.Rows.Count - MyData.Rows.Fixed).Count(Function(r) Not MyData.Rows(r).IsNode))
+        Assert.Equal("162", CStr(MyData(MyData.Rows.Fixed, 3)))
+        Dim MyCounts As C1.Win.C1Chart.ChartDataArray = FindAll(Of C1.Win.C1Chart.C1Chart)(mvarWindow.DistributionExplorer).Single().ChartGroups(0).ChartData.SeriesList(0).Y
+        Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
+    End Sub
+
     ''' <summary>Executes Quantity by month, picks Quantity on the Distribution Analysis tab, runs it and opens the explorer's Range Data; gives the tab's items.</summary>
     Private Function RunAndOpenTheRangeData() As List(Of C1.Win.C1Ribbon.RibbonItem)
         Me.ExecuteMonthlyQuantities()
