@@ -235,13 +235,8 @@ Partial Public Class SolutionSource
                                 ' Add Dummy Node
                                 vNode.Nodes.Add(New TreeNode("_node_Dummy_"))
 
-                                ' As for a pasted file, a target's placeholder goes, so it does not show beside the folder.
-                                If IsDummyNode(mvarSelectedNode) Then
-                                    mvarSelectedNode.Nodes.Clear()
-                                End If
-
-                                ' Add Empty Node
-                                mvarSelectedNode.Nodes.Add(vNode)
+                                ' A target not opened yet (its placeholder alone) lists the pasted folder with all it holds once opened.
+                                If Not IsDummyNode(mvarSelectedNode) Then mvarSelectedNode.Nodes.Add(vNode)
                                 RemoveCutItem()
                             End If
 
@@ -265,14 +260,8 @@ Partial Public Class SolutionSource
                                 oTreeNode.SelectedImageIndex = 36
                                 oTreeNode.Tag = newFile
 
-                                ' When IsDummyNode reports a placeholder, all children are
-                                ' cleared first, so the placeholder does not stay beside the real
-                                ' file.
-                                If IsDummyNode(mvarSelectedNode) Then
-                                    mvarSelectedNode.Nodes.Clear()
-                                End If
-
-                                mvarSelectedNode.Nodes.Add(oTreeNode)
+                                ' A target not opened yet (its placeholder alone) lists the pasted file with all it holds once opened.
+                                If Not IsDummyNode(mvarSelectedNode) Then mvarSelectedNode.Nodes.Add(oTreeNode)
                                 RemoveCutItem()
                             End If
                     End Select

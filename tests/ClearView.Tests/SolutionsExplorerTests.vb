@@ -307,6 +307,34 @@ Public Class SolutionsExplorerTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Issue 51: a report or a folder pasted on a folder the tree has not opened yet (after Refresh) is listed there with
+    ''' what the folder held.
+    ''' </summary>
+    <Fact>
+    Public Sub APasteOnAFolderNotOpenedYetListsItWithWhatTheFolderHeld()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            For Each MyFolder As String In {"Alpha", "Beta"}
+                Directory.CreateDirectory(Path.Combine(mvarFolder, "Reports", MyFolder))
+                File.Copy(Path.Combine(mvarFolder, "Reports", "Sub", "Saved.Cydalio"), Path.Combine(mvarFolder, "Reports", MyFolder, "Held.Cydalio"))
+            Next
+            ClickMenu(Node(MyName, "Reports"), "Refresh")
+            Dim MyClosed As Func(Of String, TreeNode) = Function(MyText) Node(MyName, "Reports").Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = MyText)
+
+            ClickMenu(Node(MyName, "Reports", "Sub", "Saved"), "Copy")
+            ClickMenu(MyClosed("Alpha"), "Paste")
+            ClickMenu(MyClosed("Sub"), "Copy")
+            ClickMenu(MyClosed("Beta"), "Paste")
+
+            Assert.Equal({"Held", "Saved"}, Texts(Node(MyName, "Reports", "Alpha")))
+            Assert.Equal({"Sub", "Held"}, Texts(Node(MyName, "Reports", "Beta")))
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AServerAddedOrADataSourcePastedIsListedAtOnce()
         Try
