@@ -520,7 +520,7 @@ Public Class CVPrintDocument
 
     Public Sub InsertC1Chart2D(ByVal MyChartToRender As C1.Win.C1Chart.C1Chart)
 
-        Dim OldSize As System.Drawing.Size
+        Dim OldBounds As System.Drawing.Rectangle
 
         Dim dScaleFactor As Double
         Dim oRenderC1Printable As RenderC1Printable
@@ -536,15 +536,15 @@ Public Class CVPrintDocument
 
         dScaleFactor = Me.GetScaleFactor(MyChartToRender)
 
-        OldSize = MyChartToRender.Size
+        OldBounds = MyChartToRender.Bounds
 
         MyChartToRender.Scale(New SizeF(CSng(dScaleFactor), CSng(dScaleFactor)))
 
         Me.RenderBlock(oRenderC1Printable)
 
-        ' Restores the control's on-screen size after rendering, since Scale resized the live
-        ' control.
-        MyChartToRender.Size = OldSize
+        ' Restores the control's on-screen size and place after rendering, since Scale resized the live
+        ' control and moved it by the same factor.
+        MyChartToRender.Bounds = OldBounds
 
     End Sub
 

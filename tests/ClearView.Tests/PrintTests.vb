@@ -9,7 +9,7 @@ Imports Xunit
 ''' Printing from the ribbon on the PDF printer that .ci/run sets up (CUPS with cups-pdf, a print lands in ~/PDF): the
 ''' Page Layout tab's margins and orientation reach Page Setup and the printed pages, a dashboard's pages take the orientation
 ''' and paper picked there; a printed page carries its text, Print Document shows a dashboard's panels fitted to the page, and
-''' a pivot's chart prints whole on its page; a report with no printable panel prints nothing.
+''' a pivot's chart prints whole on its page and stays where it stood; a report with no printable panel prints nothing.
 ''' </summary>
 Public Class PrintTests
     Inherits DashboardWindowTests
@@ -183,17 +183,21 @@ Public Class PrintTests
         Assert.True(BottomMarginIsBlank(MyPage, MyMargin))
     End Sub
 
+    ''' <summary>The chart prints whole on its page, and stands where it stood in its panel after the print (issue 51).</summary>
     <Fact>
-    Public Sub PrintOfAPivotGraphShowsTheWholeChartOnItsPage()
+    Public Sub PrintOfAPivotGraphShowsTheWholeChartOnItsPageAndLeavesItInPlace()
         Dim MySource As DataSource = SampleSource()
         ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
         Wait()
         CType(RibbonItem("RSBPivotGraph2D"), C1.Win.C1Ribbon.RibbonSplitButton).Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
         Wait()
+        Dim MyChart As C1.Win.C1Chart.C1Chart = FindAll(Of C1.Win.C1Chart.C1Chart)(mvarWindow).Single()
+        Dim MyBounds As Drawing.Rectangle = MyChart.Bounds
         Dim MyMargin As Integer
         Dim MyPages As List(Of Drawing.Bitmap) = PreviewPages("RBPrintPrint", MyMargin)
         Assert.Equal(2, MyPages.Count)
         Assert.True(BottomMarginIsBlank(MyPages(1), MyMargin))
+        Assert.Equal(MyBounds, MyChart.Bounds)
     End Sub
 
     <Fact>
