@@ -78,6 +78,8 @@ Partial Public Class PowerWindow
 
     Public Sub OnSegmentationControlEvents(ByVal MySender As Cydalio.BIAnalysis.Segmentation.SegmentationControl, ByVal MyProperty As Cydalio.BIAnalysis.Segmentation.SegmentationEvents, ByRef MyData As Object) Implements Cydalio.BIAnalysis.Segmentation.ISegmentationControlEvents.OnSegmentationControlEvents
         ShowQueryEvent(MyProperty.ToString(), MyData)
+        ' As in the main window (PowerPanels.94), the segmentation runs on its completed query's result: the panel draws its segments.
+        If MyProperty = Cydalio.BIAnalysis.Segmentation.SegmentationEvents.ExecutionCompleted AndAlso MySender.SAData IsNot Nothing Then MySender.RunSegmentation(MySender.SAData.Segmentation)
     End Sub
 
     ''' <summary>

@@ -431,7 +431,7 @@ Partial Class PowerWindow
         'RBPivotSwapAxis
         '
         Me.RBPivotSwapAxis.Name = "RBPivotSwapAxis"
-        Me.RBPivotSwapAxis.Text = "Pivot Swap Axis"
+        Me.RBPivotSwapAxis.Text = "Swap Axis"
         '
         'RBPivotOptions
         '
@@ -474,17 +474,17 @@ Partial Class PowerWindow
         'RGPivotDataRowAxis
         '
         Me.RGPivotDataRowAxis.Name = "RGPivotDataRowAxis"
-        Me.RGPivotDataRowAxis.Text = "Pivot Data Row Axis"
+        Me.RGPivotDataRowAxis.Text = "Rows"
         '
         'RGPivotDataColumnAxis
         '
         Me.RGPivotDataColumnAxis.Name = "RGPivotDataColumnAxis"
-        Me.RGPivotDataColumnAxis.Text = "Pivot Data Column Axis"
+        Me.RGPivotDataColumnAxis.Text = "Columns"
         '
         'RGPivotDataFilterAxis
         '
         Me.RGPivotDataFilterAxis.Name = "RGPivotDataFilterAxis"
-        Me.RGPivotDataFilterAxis.Text = "Pivot Data Filter Axis"
+        Me.RGPivotDataFilterAxis.Text = "Filters"
         '
         'RCTAnalysis
         '
@@ -502,13 +502,13 @@ Partial Class PowerWindow
         Me.RTConditionalAnalysis.Groups.Add(Me.RGDatabars)
         Me.RTConditionalAnalysis.Groups.Add(Me.RGIconSets)
         Me.RTConditionalAnalysis.Name = "RTConditionalAnalysis"
-        Me.RTConditionalAnalysis.Text = "Conditional Analysis"
+        Me.RTConditionalAnalysis.Text = "Conditional"
         '
         'RGConditionalSelectedMeasure
         '
         Me.RGConditionalSelectedMeasure.Items.Add(Me.RSBConditionalMeasure)
         Me.RGConditionalSelectedMeasure.Name = "RGConditionalSelectedMeasure"
-        Me.RGConditionalSelectedMeasure.Text = "Conditional Selected Measure"
+        Me.RGConditionalSelectedMeasure.Text = "Selected Measure"
         '
         'RSBConditionalMeasure
         '
@@ -534,12 +534,12 @@ Partial Class PowerWindow
         'RGHighlight
         '
         Me.RGHighlight.Name = "RGHighlight"
-        Me.RGHighlight.Text = "Highlight"
+        Me.RGHighlight.Text = "HighLight"
         '
         'RSBExceptionsAnalysis
         '
         Me.RSBExceptionsAnalysis.Name = "RSBExceptionsAnalysis"
-        Me.RSBExceptionsAnalysis.Text = "Exceptions Analysis"
+        Me.RSBExceptionsAnalysis.Text = "HighLight"
         '
         'RibbonSeparator28
         '
@@ -548,23 +548,23 @@ Partial Class PowerWindow
         'RMExceptionsEdit
         '
         Me.RMExceptionsEdit.Name = "RMExceptionsEdit"
-        Me.RMExceptionsEdit.Text = "Exceptions Edit"
+        Me.RMExceptionsEdit.Text = "Edit"
         '
         'RMExceptionsRemove
         '
         Me.RMExceptionsRemove.Name = "RMExceptionsRemove"
-        Me.RMExceptionsRemove.Text = "Exceptions Remove"
+        Me.RMExceptionsRemove.Text = "Remove"
         '
         'RGDatabars
         '
         Me.RGDatabars.Items.Add(Me.RSBDatabars)
         Me.RGDatabars.Name = "RGDatabars"
-        Me.RGDatabars.Text = "Databars"
+        Me.RGDatabars.Text = "Data bars"
         '
         'RSBDatabars
         '
         Me.RSBDatabars.Name = "RSBDatabars"
-        Me.RSBDatabars.Text = "Databars"
+        Me.RSBDatabars.Text = "Bars"
         '
         'RGIconSets
         '
@@ -588,17 +588,17 @@ Partial Class PowerWindow
         'RGSegmentationSelectedMeasure3
         '
         Me.RGSegmentationSelectedMeasure3.Name = "RGSegmentationSelectedMeasure3"
-        Me.RGSegmentationSelectedMeasure3.Text = "Segmentation Selected Measure"
+        Me.RGSegmentationSelectedMeasure3.Text = "Selected Measure"
         '
         'RGSegementationBasedOn3
         '
         Me.RGSegementationBasedOn3.Name = "RGSegementationBasedOn3"
-        Me.RGSegementationBasedOn3.Text = "Segementation Based On"
+        Me.RGSegementationBasedOn3.Text = "Based on"
         '
         'RGSegementation3View
         '
         Me.RGSegementation3View.Name = "RGSegementation3View"
-        Me.RGSegementation3View.Text = "Segementation 3View"
+        Me.RGSegementation3View.Text = "View"
         '
         'RTDistributionAnalysis
         '
@@ -612,7 +612,7 @@ Partial Class PowerWindow
         'RGDistributionSelectedMeasure
         '
         Me.RGDistributionSelectedMeasure.Name = "RGDistributionSelectedMeasure"
-        Me.RGDistributionSelectedMeasure.Text = "Distribution Selected Measure"
+        Me.RGDistributionSelectedMeasure.Text = "Selected Measure"
         '
         'RGLowArea
         '
@@ -725,7 +725,7 @@ Partial Class PowerWindow
         Me.RGTextEffect.Items.Add(Me.RTBTextEffectRaised)
         Me.RGTextEffect.Items.Add(Me.RibbonSeparator23)
         Me.RGTextEffect.Name = "RGTextEffect"
-        Me.RGTextEffect.Text = "Text Effect"
+        Me.RGTextEffect.Text = "Effects"
         '
         'RGBorder
         '
@@ -736,7 +736,7 @@ Partial Class PowerWindow
         'RMBorders
         '
         Me.RMBorders.Name = "RMBorders"
-        Me.RMBorders.Text = "Borders"
+        Me.RMBorders.Text = "Border"
         '
         'RGAlignment
         '
@@ -759,17 +759,17 @@ Partial Class PowerWindow
         Me.RGPivotInsertFunctions.Items.Add(Me.RSBInsertFunctionsLeft)
         Me.RGPivotInsertFunctions.Items.Add(Me.RSBInsertFunctionsRight)
         Me.RGPivotInsertFunctions.Name = "RGPivotInsertFunctions"
-        Me.RGPivotInsertFunctions.Text = "Pivot Insert Functions"
+        Me.RGPivotInsertFunctions.Text = "Insert"
         '
         'RSBInsertFunctionsTop
         '
         Me.RSBInsertFunctionsTop.Name = "RSBInsertFunctionsTop"
-        Me.RSBInsertFunctionsTop.Text = "Insert Functions Top"
+        Me.RSBInsertFunctionsTop.Text = "Top"
         '
         'RSBInsertFunctionsBottom
         '
         Me.RSBInsertFunctionsBottom.Name = "RSBInsertFunctionsBottom"
-        Me.RSBInsertFunctionsBottom.Text = "Insert Functions Bottom"
+        Me.RSBInsertFunctionsBottom.Text = "Bottom"
         '
         'RibbonSeparator58
         '
@@ -778,12 +778,12 @@ Partial Class PowerWindow
         'RSBInsertFunctionsLeft
         '
         Me.RSBInsertFunctionsLeft.Name = "RSBInsertFunctionsLeft"
-        Me.RSBInsertFunctionsLeft.Text = "Insert Functions Left"
+        Me.RSBInsertFunctionsLeft.Text = "Left"
         '
         'RSBInsertFunctionsRight
         '
         Me.RSBInsertFunctionsRight.Name = "RSBInsertFunctionsRight"
-        Me.RSBInsertFunctionsRight.Text = "Insert Functions Right"
+        Me.RSBInsertFunctionsRight.Text = "Right"
         '
         'RGPivotDataGeneral
         '
@@ -804,22 +804,22 @@ Partial Class PowerWindow
         'RBHistoryFirst
         '
         Me.RBHistoryFirst.Name = "RBHistoryFirst"
-        Me.RBHistoryFirst.Text = "History First"
+        Me.RBHistoryFirst.Text = "First"
         '
         'RBHistoryPrevious
         '
         Me.RBHistoryPrevious.Name = "RBHistoryPrevious"
-        Me.RBHistoryPrevious.Text = "History Previous"
+        Me.RBHistoryPrevious.Text = "Previous"
         '
         'RBHistoryNext
         '
         Me.RBHistoryNext.Name = "RBHistoryNext"
-        Me.RBHistoryNext.Text = "History Next"
+        Me.RBHistoryNext.Text = "Next"
         '
         'RBHistoryLast
         '
         Me.RBHistoryLast.Name = "RBHistoryLast"
-        Me.RBHistoryLast.Text = "History Last"
+        Me.RBHistoryLast.Text = "Last"
         '
         'RibbonSeparator1
         '
@@ -869,12 +869,12 @@ Partial Class PowerWindow
         'RGPivotOptionsDisplay
         '
         Me.RGPivotOptionsDisplay.Name = "RGPivotOptionsDisplay"
-        Me.RGPivotOptionsDisplay.Text = "Pivot Options Display"
+        Me.RGPivotOptionsDisplay.Text = "Display"
         '
         'RGPivotOptionsShowHide
         '
         Me.RGPivotOptionsShowHide.Name = "RGPivotOptionsShowHide"
-        Me.RGPivotOptionsShowHide.Text = "Pivot Options Show Hide"
+        Me.RGPivotOptionsShowHide.Text = "Show/Hide"
         '
         'RibbonSeparator8
         '
@@ -897,7 +897,7 @@ Partial Class PowerWindow
         'RGPivotOptionsEditor
         '
         Me.RGPivotOptionsEditor.Name = "RGPivotOptionsEditor"
-        Me.RGPivotOptionsEditor.Text = "Pivot Options Editor"
+        Me.RGPivotOptionsEditor.Text = "Editor"
         '
         'RBShowEditor
         '
@@ -907,7 +907,7 @@ Partial Class PowerWindow
         'RMExceptionsView
         '
         Me.RMExceptionsView.Name = "RMExceptionsView"
-        Me.RMExceptionsView.Text = "Exceptions View"
+        Me.RMExceptionsView.Text = "View"
         '
         'RCTSparkline
         '
@@ -1068,12 +1068,12 @@ Partial Class PowerWindow
         'RMGraphAxisTitle
         '
         Me.RMGraphAxisTitle.Name = "RMGraphAxisTitle"
-        Me.RMGraphAxisTitle.Text = "Graph Axis Title"
+        Me.RMGraphAxisTitle.Text = "Axis Title"
         '
         'RMGraphLegends
         '
         Me.RMGraphLegends.Name = "RMGraphLegends"
-        Me.RMGraphLegends.Text = "Graph Legends"
+        Me.RMGraphLegends.Text = "Legends"
         '
         'RMGraphDataLabels
         '
@@ -1107,12 +1107,12 @@ Partial Class PowerWindow
         'RMGraphAxes
         '
         Me.RMGraphAxes.Name = "RMGraphAxes"
-        Me.RMGraphAxes.Text = "Graph Axes"
+        Me.RMGraphAxes.Text = "Axes"
         '
         'RMGraphGridLines
         '
         Me.RMGraphGridLines.Name = "RMGraphGridLines"
-        Me.RMGraphGridLines.Text = "Graph Grid Lines"
+        Me.RMGraphGridLines.Text = "Gridlines"
         '
         'RBGraphReset
         '
@@ -1485,17 +1485,17 @@ Partial Class PowerWindow
         'RTBTextEffectFlat
         '
         Me.RTBTextEffectFlat.Name = "RTBTextEffectFlat"
-        Me.RTBTextEffectFlat.Text = "Text Effect Flat"
+        Me.RTBTextEffectFlat.Text = "Flat"
         '
         'RTBTextEffectInset
         '
         Me.RTBTextEffectInset.Name = "RTBTextEffectInset"
-        Me.RTBTextEffectInset.Text = "Text Effect Inset"
+        Me.RTBTextEffectInset.Text = "Inset"
         '
         'RTBTextEffectRaised
         '
         Me.RTBTextEffectRaised.Name = "RTBTextEffectRaised"
-        Me.RTBTextEffectRaised.Text = "Text Effect Raised"
+        Me.RTBTextEffectRaised.Text = "Raised"
         '
         'RTBAlignVertical
         '
@@ -1738,7 +1738,7 @@ Partial Class PowerWindow
         'RGSegmentationAnalysisConnectTo
         '
         Me.RGSegmentationAnalysisConnectTo.Name = "RGSegmentationAnalysisConnectTo"
-        Me.RGSegmentationAnalysisConnectTo.Text = "Segmentation Analysis Connect To"
+        Me.RGSegmentationAnalysisConnectTo.Text = "Connect to"
         '
         'RCTSnapshot
         '

@@ -9,7 +9,7 @@ Imports Xunit
 ''' <summary>
 ''' The segmentation designer (PowerSegmentation) as a data source's New Segmentation Analysis opens it over the sample
 ''' cube: a node picked in its cube browsers gets the add-to menus, whose items fill the rows and measure lists; Accept
-''' gives the segmentation the window runs, its segments the members of the chosen level with their sums.
+''' gives the segmentation the window runs, its segments the members of the chosen level with their sums, and a New Window draws them too.
 ''' </summary>
 Public Class SegmentationDesignerTests
     Inherits SampleWindowTests
@@ -71,6 +71,29 @@ Public Class SegmentationDesignerTests
         Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegments)
         ' The panel draws its own segmentation, run on the result without a click on the tab's measure button.
         Assert.Equal({"Bikes", "Accessories", "Clothing"}, mvarWindow.SegmentationControl.SAData.Segmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption))
+    End Sub
+
+    ''' <summary>
+    ''' Issue 51: New Window on the designed segmentation draws its segments there too, and the new window's Segmentation
+    ''' Analysis tab shows its groups under the first commit's captions.
+    ''' </summary>
+    <Fact>
+    Public Sub ANewWindowOfTheSegmentationDrawsItsSegmentsToo()
+        Design(Sub(MyDialog)
+                   AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
+                   AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
+               End Sub)
+
+        WindowRibbon.Item(Of C1.Win.C1Ribbon.RibbonSplitButton)(mvarWindow, "RSBNewWindow").PerformClick()
+
+        Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
+        Try
+            Wait()
+            Assert.Equal({"Bikes", "Accessories", "Clothing"}, MyWindow.SegmentationControl.SAData.Segmentation.SegmentationCells.Cast(Of Cydalio.Olap.Data.ISegmentationCell)().Select(Function(c) c.Caption))
+            Assert.Equal({"Selected Measure", "Based on", "View"}, FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(MyWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTSegmentationAnalysis").Groups.Cast(Of C1.Win.C1Ribbon.RibbonGroup)().Select(Function(g) g.Text))
+        Finally
+            MyWindow.Close()
+        End Try
     End Sub
 
     ''' <summary>A member added to the filter list slices the segmentation: the categories' sales of 2024 only.</summary>
