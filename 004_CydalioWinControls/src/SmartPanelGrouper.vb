@@ -202,6 +202,14 @@ Partial Public Class SmartPanelGrouper
     MyBase.OnSizeChanged(e)
   End Sub
 
+  ''' <summary>
+  ''' A sheet that is not shown gets its size before its handle: its panes are laid out when the handle comes.
+  ''' </summary>
+  Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+    MyBase.OnHandleCreated(e)
+    ResetPanes(False)
+  End Sub
+
 #End Region
 
 #Region "Smart Panel Groups Properties"

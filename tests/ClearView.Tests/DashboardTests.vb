@@ -150,6 +150,17 @@ Public Class DashboardTests
         Return MySheets.Select(Function(s) Cells(CType(s.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().First().SmartPanels(0).Controls(0), Cydalio.Win.OLAP.PivotTable))).ToArray()
     End Function
 
+    ''' <summary>Clicks each sheet's tab in turn and gives whether its first panel then fills the sheet's panel area.</summary>
+    Private Shared Function FillWhenShown(ByVal MyDocument As Object) As Boolean()
+        Dim MyFills As New List(Of Boolean)
+        For Each MySheet As Cydalio.Win.OLAP.Source.CVReportSheet In CType(MyDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets
+            CType(MySheet.Parent, TabControl).SelectedTab = MySheet
+            Application.DoEvents()
+            MyFills.Add(MySheet.MainPanel.FirstGroup.SmartPanels(0).Size = MySheet.MainPanel.ClientSize)
+        Next
+        Return MyFills.ToArray()
+    End Function
+
     <Fact>
     Public Sub DuplicateSheetAndNewWindowShowTheDesignedPivot()
         DesignSamplePivot()
@@ -161,10 +172,15 @@ Public Class DashboardTests
         Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
         Try
             Assert.Equal({MyCells, MyCells}, SheetCells(CType(MyWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)()))
+            ' The sheet the new window does not select fills its sheet when its tab is clicked, as the first does.
+            Assert.Equal({True, True}, FillWhenShown(MyWindow.CurrentDocument))
         Finally
             MyWindow.Close()
         End Try
-        SaveAndReopen(Sub() Assert.Equal({MyCells, MyCells}, SheetCells(Sheets())))
+        SaveAndReopen(Sub()
+                          Assert.Equal({MyCells, MyCells}, SheetCells(Sheets()))
+                          Assert.Equal({True, True}, FillWhenShown(mvarWindow.CurrentDocument))
+                      End Sub)
         Unregister()
     End Sub
 
