@@ -153,7 +153,10 @@ Namespace C1.Win.C1Ribbon
         End Sub
         ''' <summary>Puts the tool strip items of the collection into target.</summary>
         Friend Sub Fill(target As ToolStripItemCollection)
-            target.Clear()
+            ' one by one: under Mono Clear leaves a ToolStripControlHost its strip, so added again it shows no control
+            For i = target.Count - 1 To 0 Step -1
+                target.RemoveAt(i)
+            Next
             For Each it In Me
                 If it IsNot Nothing AndAlso it.StripItem IsNot Nothing Then target.Add(it.StripItem)
             Next
@@ -506,9 +509,11 @@ Namespace C1.Win.C1Ribbon
             Me.New(New ToolStrip() With {.GripStyle = ToolStripGripStyle.Hidden, .AutoSize = True, .Dock = DockStyle.None, .BackColor = Color.Transparent})
         End Sub
         Private Sub New(strip As ToolStrip)
-            MyBase.New(New ToolStripControlHost(strip))
+            MyBase.New(New ToolStripControlHost(strip) With {.ControlAlign = ContentAlignment.TopLeft})
             Me.Strip = strip
             Items = New RibbonItemCollection(Sub() Items.Fill(strip.Items)) With {.Owner = Me}
+            ' Mono gives a hosted strip no size of its own: it takes its items' width at each layout, so none overflows
+            AddHandler strip.Layout, Sub(s, e) strip.Size = strip.PreferredSize
             AddHandler strip.SizeChanged, Sub(s, e) StripItem.Size = strip.PreferredSize
         End Sub
     End Class
@@ -763,6 +768,8 @@ Namespace C1.Win.C1Ribbon
             End Get
             Set(value As Integer)
                 StripItem.Width = value
+                ' Mono lays a tool strip text box out at its text's width unless its box has a minimum
+                DirectCast(StripItem, ToolStripTextBox).Control.MinimumSize = New Size(value, 0)
             End Set
         End Property
         Public Property TextAreaWidth As Integer
