@@ -810,7 +810,8 @@ Namespace C1.Win.C1InputPanel
             Dim collapsed = False
             For Each it In Items
                 If TypeOf it Is InputGroupHeader Then
-                    collapsed = DirectCast(it, InputGroupHeader).Collapsed
+                    ' a header that can't collapse keeps its items shown
+                    collapsed = DirectCast(it, InputGroupHeader).Collapsed AndAlso DirectCast(it, InputGroupHeader).Collapsible
                     it.Control.Visible = it.Visibility = Visibility.Visible
                 Else
                     it.Control.Visible = Not collapsed AndAlso it.Visibility = Visibility.Visible

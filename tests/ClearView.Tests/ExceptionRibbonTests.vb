@@ -39,8 +39,9 @@ Public Class ExceptionRibbonTests
 
     ''' <summary>
     ''' After Top 10 Items on a Sales Amount cell, Exceptions Edit, View and Remove list the exception (and the Conditional
-    ''' Measure split button its measure): Edit shows its rule in the exceptions dialog and Top 1 marks Bikes only, View lists
-    ''' that cell in the Conditional Explorer, Remove takes the exception and its marks away and empties the menus.
+    ''' Measure split button its measure): Edit shows its rule in the exceptions dialog, its Value box on screen, and Top 1
+    ''' marks Bikes only, View lists that cell in the Conditional Explorer, Remove takes the exception and its marks away and
+    ''' empties the menus.
     ''' </summary>
     <Fact>
     Public Sub AnExceptionIsEditedViewedAndRemovedFromTheRibbon()
@@ -65,7 +66,8 @@ Public Class ExceptionRibbonTests
                                      If MyDialog Is Nothing Then Return
                                      MyTimer.Stop()
                                      Dim MyValue As C1.Win.C1InputPanel.InputNumericBox = FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(MyDialog).Single().Items.OfType(Of C1.Win.C1InputPanel.InputNumericBox)().Single(Function(i) i.Name = "C1Value")
-                                     MyShown = CDec(MyValue.Value) = 10
+                                     ' the Value box is shown under its Setting header (issue 50: the header's group stayed closed)
+                                     MyShown = CDec(MyValue.Value) = 10 AndAlso MyValue.Control.Visible
                                      MyValue.Value = 1
                                      FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.OfType(Of RibbonButton)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
                                  End Sub
