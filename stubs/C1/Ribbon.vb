@@ -813,7 +813,11 @@ Namespace C1.Win.C1Ribbon
             mLabel = New Label() With {.AutoSize = True, .Visible = False, .Anchor = AnchorStyles.Left}
             box.Controls.Add(mLabel)
             box.Controls.Add(c)
-            AddHandler box.SizeChanged, Sub(s, e) StripItem.Size = box.PreferredSize
+            ' a new preferred size only: the strip may lay the host out lower, and sizing it again each time never ends
+            Dim last As Size
+            AddHandler box.SizeChanged, Sub(s, e)
+                                            If box.PreferredSize <> last Then last = box.PreferredSize : StripItem.Size = last
+                                        End Sub
         End Sub
         ''' <summary>The caption shown before the editor.</summary>
         Public Property Label As String

@@ -96,9 +96,29 @@ Public Class PrintTests
         Return MyShown.ToString()
     End Function
 
+    ''' <summary>
+    ''' Shows the Page Layout tab as a click on its header does and lets the window answer; fails, rather than hangs the run,
+    ''' when the window stops answering (issue 50: the tab's numeric boxes sized their tool strip hosts without end).
+    ''' </summary>
+    Private Sub ShowPageLayoutTab()
+        Dim MyRibbon As C1.Win.C1Ribbon.C1Ribbon = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single()
+        Dim MyHung As Boolean = False
+        ' a window that has not answered in 30 seconds is closed by a message the timer's thread queues for it
+        Using MyWatch As New Threading.Timer(Sub() mvarWindow.BeginInvoke(New MethodInvoker(Sub()
+                                                                                              MyHung = True
+                                                                                              mvarWindow.Dispose()
+                                                                                          End Sub)), Nothing, 30000, Threading.Timeout.Infinite)
+            MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().Single(Function(t) t.Name = "RTPageLayout")
+            Wait()
+        End Using
+        Assert.False(MyHung, "the window stopped answering on the Page Layout tab")
+        Assert.Equal("Page Layout", MyRibbon.SelectedTab.Text)
+    End Sub
+
     <Fact>
     Public Sub PrintPrintsThePreviewedPivotOnThePdfPrinterInLandscape()
         OpenPivotWithLayout()
+        ShowPageLayoutTab()
         CType(RibbonItem("RTBPrintFooter"), C1.Win.C1Ribbon.RibbonTextBox).Text = "Page &p of &P"
         Dim MyDocument As Drawing.Printing.PrintDocument = Nothing
         Dim MyText As String = PrintToPdf(MyDocument)
