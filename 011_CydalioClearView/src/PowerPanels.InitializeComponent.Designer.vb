@@ -3477,6 +3477,9 @@ Partial Class PowerPanels
     Friend WithEvents rnbRotationX As C1.Win.C1Ribbon.RibbonNumericBox
     Friend WithEvents rnbRotationY As C1.Win.C1Ribbon.RibbonNumericBox
     Friend WithEvents rnbRotationZ As C1.Win.C1Ribbon.RibbonNumericBox
+    ' Only holds the panel header's items until PreparePanelHeaderMenus moves them into the clicked header's menu; the
+    ' form's own ContextMenuStrip would open at every right-click in the window.
+    Private Shadows ContextMenuStrip As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents MenuCopyPanel As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuPastePanel As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuCopyPanelMembers As System.Windows.Forms.ToolStripMenuItem

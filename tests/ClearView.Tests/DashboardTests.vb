@@ -38,16 +38,36 @@ Public Class DashboardTests
         Assert.Equal(Filled, Contents(MySheets(1)))
     End Sub
 
+    ''' <summary>Clicks the mouse button (1 left, 3 right) at the middle of the bounds on screen, as a user does (xdotool on the display).</summary>
+    Private Shared Sub MouseClick(ByVal MyOwner As Control, ByVal MyBounds As Drawing.Rectangle, ByVal MyButton As Integer)
+        Dim MyPoint As Drawing.Point = MyOwner.PointToScreen(New Drawing.Point(MyBounds.X + MyBounds.Width \ 2, MyBounds.Y + MyBounds.Height \ 2))
+        Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", MyPoint.X, MyPoint.Y, MyButton)).WaitForExit()
+        Wait()
+    End Sub
+
+    ''' <summary>
+    ''' A real right-click on a panel header opens its menu alone (the window's own menu, which held the header's items,
+    ''' opened over it and took their rows, issue 55); a real click on Insert opens the data reports, Web Page... inserts a page.
+    ''' </summary>
     <Fact>
     Public Sub InsertOffersTheDataReportsInAPanelOfTheDefaultDashboard()
         mvarWindow.Show()
         Click("RSBNewDashboard")
         Dim MyHeader As CPHeader = Panels()(0).CPHeaders(0)
-        GetType(CPHeaderControl).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Panels()(0), New Object() {New MouseEventArgs(MouseButtons.Right, 1, MyHeader.DrawBounds.X + 5, MyHeader.DrawBounds.Y + 5, 0)})
-        MyHeader.PopupMenu.Close()
+        MouseClick(Panels()(0), MyHeader.DrawBounds, 3)
+        Assert.True(MyHeader.PopupMenu.Visible)
+        Assert.False(CType(mvarWindow, Form).ContextMenuStrip IsNot Nothing AndAlso CType(mvarWindow, Form).ContextMenuStrip.Visible)
         Dim MyInsert As ToolStripMenuItem = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(m) m.DropDownItems.OfType(Of ToolStripMenuItem)().Any(Function(i) i.Text = "Web Page..."))
+        MouseClick(MyHeader.PopupMenu, MyInsert.Bounds, 1)
+        Assert.True(MyInsert.DropDown.Visible)
         Assert.Equal({"Olap Report (By Designer)...", "Olap Report (By Editor)...", "Segmentation Analysis Report...", "Rank Trend Analysis Report...", "Sql Report...", "DAX Report...", "Web Page...", "Reporting Services Report..."},
                      MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Where(Function(i) i.Enabled).Select(Function(i) i.Text))
+        WithDialog(Of Cydalio.ClearView.DialogWebPageURL)(Sub() MouseClick(MyInsert.DropDown, MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Web Page...").Bounds, 1),
+                                                          Sub(d)
+                                                              DialogItem(d, "txtName").Text = "http://localhost/catalog/page.html"
+                                                              StatusButton(d, "ButtonOK").PerformClick()
+                                                          End Sub)
+        Assert.Equal("http://localhost/catalog/page.html", CType(Panels()(0).Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource).NavigatedUrl)
     End Sub
 
     <Fact>
