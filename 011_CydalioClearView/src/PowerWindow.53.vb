@@ -150,6 +150,7 @@ Partial Public Class PowerWindow
         MenuInsertSqlQuery = New System.Windows.Forms.ToolStripMenuItem("Sql Report...")
         MenuInsertWebUrl = New System.Windows.Forms.ToolStripMenuItem("Web Page...")
         MenuInsertRSReport = New System.Windows.Forms.ToolStripMenuItem("Reporting Services Report...")
+        MenuInsert.DropDownItems.AddRange(New ToolStripItem() {MenuInsertOlapReport, MenuInsertOlapEditor, MenuInsertSegmentation, MenuInsertRankTrend, MenuInsertSqlQuery, MenuInsertWebUrl, MenuInsertRSReport})
 
         ' Every insert entry shares one handler, which has to tell them apart by sender.
         AddHandler MenuInsertOlapReport.Click, AddressOf OnPanelHeaderMenuClick

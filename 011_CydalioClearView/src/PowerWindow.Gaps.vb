@@ -83,15 +83,23 @@ Partial Public Class PowerWindow
     End Sub
 
     ''' <summary>
-    ''' A click on a panel header opens the panel menu (copy, paste, close, refresh, new window,
-    ''' insert, graphs, properties) at the click. (PowerWindow.51 fills another designer's menus.)
+    ''' The clicked header's menu, which a right-click opens, holds the panel items (copy, paste,
+    ''' close, new window, insert, graphs) with the main window's captions (PowerPanels.54).
+    ''' (PowerWindow.51 fills another designer's menus.)
     ''' </summary>
     Friend Sub PreparePanelHeaderMenus(ByVal e As Cydalio.Win.Controls.CPHeaderClickEventArgs) Implements ISmartPanel.PreparePanelHeaderMenus
         CreatePanelHeaderMenus()
         If e Is Nothing Then Exit Sub
-        Dim MyMenu As New ContextMenuStrip
-        MyMenu.Items.AddRange(New ToolStripItem() {MenuCopyPanel, MenuPastePanel, MenuPastePanelMembers, MenuClosePanel, MenuRefreshPanel, MenuNewWindow, MenuInsert, MenuRankQuadrantGraph, MenuCurrentMemberGraph, MenuPanelProperties})
-        MyMenu.Show(Cursor.Position)
+        MenuCopyPanel.Text = My.Resources.CopyPanel
+        MenuPastePanel.Text = My.Resources.PastePanel
+        MenuPastePanelMembers.Text = My.Resources.PastePanelMembers
+        MenuClosePanel.Text = My.Resources.ClosePanel
+        MenuNewWindow.Text = My.Resources.NewWindow
+        MenuInsert.Text = My.Resources.Insert
+        MenuRankQuadrantGraph.Text = My.Resources.RankQuadrantGraph
+        MenuCurrentMemberGraph.Text = My.Resources.CurrentMemberGraph
+        e.Header.PopupMenu.Items.Clear()
+        e.Header.PopupMenu.Items.AddRange(New ToolStripItem() {MenuCopyPanel, MenuPastePanel, MenuPastePanelMembers, MenuClosePanel, MenuNewWindow, MenuInsert, MenuRankQuadrantGraph, MenuCurrentMemberGraph})
     End Sub
 
     Private mvarColorSchema As Cydalio.Common.Constants.ColorSchemaEnum

@@ -47,7 +47,8 @@ Public Class DashboardTests
 
     ''' <summary>
     ''' A real right-click on a panel header opens its menu alone (the window's own menu, which held the header's items,
-    ''' opened over it and took their rows, issue 55); a real click on Insert opens the data reports, Web Page... inserts a page.
+    ''' opened over it and took their rows, issue 55); a real click on Insert opens the data reports, Web Page... inserts a page;
+    ''' the same in the New Window.
     ''' </summary>
     <Fact>
     Public Sub InsertOffersTheDataReportsInAPanelOfTheDefaultDashboard()
@@ -62,12 +63,27 @@ Public Class DashboardTests
         Assert.True(MyInsert.DropDown.Visible)
         Assert.Equal({"Olap Report (By Designer)...", "Olap Report (By Editor)...", "Segmentation Analysis Report...", "Rank Trend Analysis Report...", "Sql Report...", "DAX Report...", "Web Page...", "Reporting Services Report..."},
                      MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Where(Function(i) i.Enabled).Select(Function(i) i.Text))
-        WithDialog(Of Cydalio.ClearView.DialogWebPageURL)(Sub() MouseClick(MyInsert.DropDown, MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Web Page...").Bounds, 1),
+        Dim MyInsertPage As Action = Sub() WithDialog(Of Cydalio.ClearView.DialogWebPageURL)(Sub() MouseClick(MyInsert.DropDown, MyInsert.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Web Page...").Bounds, 1),
                                                           Sub(d)
                                                               DialogItem(d, "txtName").Text = "http://localhost/catalog/page.html"
                                                               StatusButton(d, "ButtonOK").PerformClick()
                                                           End Sub)
+        MyInsertPage()
         Assert.Equal("http://localhost/catalog/page.html", CType(Panels()(0).Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource).NavigatedUrl)
+        ' The New Window's header menu reads the same captions, and its Insert opens the same reports (its rows were blank, Insert had none).
+        Click("RSBNewWindow")
+        Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
+        Try
+            Dim MyPanel As SmartPanel = MyWindow.CurrentSheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().SelectMany(Function(v) v.SmartPanels.Cast(Of SmartPanel)()).ElementAt(1)
+            MyHeader = MyPanel.CPHeaders(0)
+            MouseClick(MyPanel, MyHeader.DrawBounds, 3)
+            MyInsert = MyHeader.PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(m) m.Text = "Insert")
+            MouseClick(MyHeader.PopupMenu, MyInsert.Bounds, 1)
+            MyInsertPage()
+            Assert.Equal("http://localhost/catalog/page.html", CType(MyPanel.Controls(0), Cydalio.Win.OLAP.Source.WebBrowserSource).NavigatedUrl)
+        Finally
+            MyWindow.Close()
+        End Try
     End Sub
 
     <Fact>
