@@ -321,11 +321,16 @@ Partial Public Class AdomdPivotTable
         Return Not MyFound
     End Function
 
-    ''' <summary>Writes the table's query into the report file's query: the MDX it runs.</summary>
+    ''' <summary>Writes the table's query into the report file's query: the MDX it runs and the objects of its parser builder's axes.</summary>
     Public Overrides Sub SaveQuery(ByVal MySource As Object, Optional ByVal MyIncludeAll As Boolean = True)
         Dim MyPivotQuery As Cydalio.Solutions.PivotQuery = TryCast(MySource, Cydalio.Solutions.PivotQuery)
         If MyPivotQuery Is Nothing Then Exit Sub
         MyPivotQuery.CurrentMdx = Me.TableMdxCommand()
+        If mvarParserBuilder IsNot Nothing Then
+            For Each MyAxis As KeyValuePair(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode) In Me.QueryAxes(MyPivotQuery)
+                Cydalio.OlapParser.ParserObjects.SaveAxisMembers(MyAxis.Value, MyAxis.Key.ParserObjects)
+            Next
+        End If
         Me.SaveParameters(MyPivotQuery)
         Me.SaveCellNotes(MyPivotQuery)
     End Sub
@@ -357,17 +362,36 @@ Partial Public Class AdomdPivotTable
         Next
     End Sub
 
-    ''' <summary>Reads the layout a report file's query holds: its cube and MDX give the parser builder and the pivot data.</summary>
+    ''' <summary>
+    ''' Reads the layout a report file's query holds: its cube and MDX give the pivot data, the objects its axes keep
+    ''' (SaveQuery) the parser builder the table had.
+    ''' </summary>
     Private Function ParseQuery(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery) As Boolean
         If MyPivotQuery.Cube Is Nothing Then Return False
         Dim MyMdxCommand As String = MyPivotQuery.CurrentMdx
         If String.IsNullOrEmpty(MyMdxCommand) Then MyMdxCommand = MyPivotQuery.OrginalMdx
         If String.IsNullOrEmpty(MyMdxCommand) Then Return False
         mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyPivotQuery.Cube)
+        For Each MyAxis As KeyValuePair(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode) In Me.QueryAxes(MyPivotQuery)
+            Dim MyObjects As New Cydalio.OlapParser.ParserObjects
+            For Each MyNode As System.Xml.XmlNode In MyAxis.Value.SelectNodes("AxisMember/*")
+                MyObjects.AddAxisMember(MyPivotQuery.Cube, MyNode)
+            Next
+            MyAxis.Key.ExtractParserObjects(MyObjects)
+        Next
+        mvarParserBuilder = mvarParserBuilder.Clone(True)
+        ' Where the axes' objects don't give the saved MDX again (a function or calculated member they don't keep), the MDX alone runs.
+        If CStr(mvarParserBuilder) <> MyMdxCommand Then mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyPivotQuery.Cube)
         mvarPivotData = New Cydalio.Olap.Data.PivotData(MyPivotQuery.Cube, MyMdxCommand, False)
         Me.ParseParameters(MyPivotQuery)
         Me.ParseCellNotes(MyPivotQuery)
         Return True
+    End Function
+
+    ''' <summary>Each axis of the table's parser builder with the node of a report file's query that keeps its objects.</summary>
+    Private Function QueryAxes(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery) As Dictionary(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode)
+        Return New Dictionary(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode) From {{mvarParserBuilder.ColumnParser, MyPivotQuery.ColumnAxisNode("AxisMembers")}, {mvarParserBuilder.RowParser, MyPivotQuery.RowAxisNode("AxisMembers")},
+            {mvarParserBuilder.FilterParser, MyPivotQuery.FilterAxisNode("AxisMembers")}, {mvarParserBuilder.SubcubeParser, MyPivotQuery.SubcubeAxisNode("AxisMembers")}}
     End Function
 
     ''' <summary>Moves the table's query onto another data source's cube and runs it there.</summary>

@@ -194,6 +194,23 @@ Public MustInherit Class CubeWindowTests
         Wait()
     End Sub
 
+    ''' <summary>
+    ''' Saves the window's report with Save, named after the source, into the personal solution's first folder, and closes
+    ''' it; gives the search of the report's node in the Solutions explorer.
+    ''' </summary>
+    Protected Function SaveAndClose() As Func(Of TreeNode)
+        WithDialog(Of DialogSave)(AddressOf CType(Member(mvarWindow, "RBSave"), RibbonButton).PerformClick,
+            Sub(d)
+                Member(d, "txtName").Text = mvarSourceName
+                Dim MySolution As TreeNode = FindNode(d.tvLocation.Nodes, Function(n) n.Tag Is PersonalSolution())
+                MySolution.Expand()
+                Raise(d.tvLocation, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MySolution.Nodes.Cast(Of TreeNode)().First(Function(n) TypeOf n.Tag Is SolutionFolder), MouseButtons.Left, 1, 2, 2))
+                Member(d, "ButtonOK").PerformClick()
+            End Sub)
+        CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
+        Return Function() FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is SolutionFile AndAlso n.Text = mvarSourceName)
+    End Function
+
     ''' <summary>Clicks the window's button of that name and picks the registered source in the dialog it opens; MyWork runs on the form of type T that follows.</summary>
     Protected Sub OpenOnSource(Of T As Form)(ByVal MyButton As String, ByVal MyWork As Action(Of T))
         RegisterSampleCube()
@@ -266,17 +283,8 @@ Public Class CubeRegistrationTests
         Try
             DesignSamplePivot()
             Dim MyCells As String() = Cells()
-            WithDialog(Of DialogSave)(AddressOf CType(Member(mvarWindow, "RBSave"), RibbonButton).PerformClick,
-                Sub(d)
-                    Member(d, "txtName").Text = mvarSourceName
-                    Dim MySolution As TreeNode = FindNode(d.tvLocation.Nodes, Function(n) n.Tag Is PersonalSolution())
-                    MySolution.Expand()
-                    Raise(d.tvLocation, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MySolution.Nodes.Cast(Of TreeNode)().First(Function(n) TypeOf n.Tag Is SolutionFolder), MouseButtons.Left, 1, 2, 2))
-                    Member(d, "ButtonOK").PerformClick()
-                End Sub)
-            Dim MyReport As Func(Of TreeNode) = Function() FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is SolutionFile AndAlso n.Text = mvarSourceName)
+            Dim MyReport As Func(Of TreeNode) = SaveAndClose()
             MyPath = CType(MyReport().Tag, SolutionFile).FullName
-            CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
             Dim MyAdd As ToolStripMenuItem = ExplorerMenu(FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is Solution), "Add Server", "Microsoft Analysis Server")
             WithDialog(Of Cydalio.Win.Connection.DialogCubeConnection)(AddressOf MyAdd.PerformClick, Sub(d) Assert.True(ConnectCube(d, "SampleCube.xml", mvarSourceName & " 2")))
 

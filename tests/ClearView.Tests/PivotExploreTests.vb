@@ -6,9 +6,9 @@ Imports Xunit
 
 ''' <summary>
 ''' Exploring a pivot from the window's ribbon and the grid's menus once it shows data (the pivot of two measures by
-''' product category designed from New Report Olap): Pivot Swap Axis puts the measures on the rows, and the history's
-''' Previous and Next go back to the first layout and forth to the swapped one, their buttons enabled as the history
-''' allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the ribbon's Rows group holds a
+''' product category designed from New Report Olap): Pivot Swap Axis puts the measures on the rows (also once the pivot
+''' is saved, closed and executed again from the Solutions explorer), and the history's Previous and Next go back to the
+''' first layout and forth to the swapped one, their buttons enabled as the history allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
 ''' the member search dialog; Refresh runs the pivot's query again.
 ''' </summary>
@@ -37,6 +37,25 @@ Public Class PivotExploreTests
             Click("RBHistoryNext")
             Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
         Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>The pivot saved, closed and executed again from the Solutions explorer swaps its axes as the one designed does.</summary>
+    <Fact>
+    Public Sub AReopenedPivotSwapsItsAxes()
+        Dim MyPath As String = Nothing
+        Try
+            DesignSamplePivot()
+            Dim MyReport As Func(Of TreeNode) = SaveAndClose()
+            MyPath = CType(MyReport().Tag, Cydalio.Solutions.SolutionFile).FullName
+            ExplorerMenu(MyReport(), "Execute").PerformClick()
+            Wait()
+            Assert.Contains("Bikes|92,100.00|68", Cells())
+            Click("RBPivotSwapAxis")
+            Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
+        Finally
+            If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
             Unregister()
         End Try
     End Sub
