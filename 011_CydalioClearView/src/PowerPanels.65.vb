@@ -90,6 +90,8 @@ Partial Public Class PowerPanels
 
 		End Try
 
+		Me.SetCursor(Cursors.Default)
+
 	End Sub
 
 	Private Sub OnMenuPrintDocument(ByVal MySender As Object, ByVal e As EventArgs)
@@ -97,6 +99,8 @@ Partial Public Class PowerPanels
 		Me.SetCursor(Cursors.WaitCursor)
 
 		PrintDocument()
+
+		Me.SetCursor(Cursors.Default)
 
 	End Sub
 

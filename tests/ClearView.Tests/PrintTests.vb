@@ -31,6 +31,7 @@ Public Class PrintTests
         Assert.True(mvarWindow.CVPageSettings.Landscape)
         Assert.Equal(118, mvarWindow.CVPageSettings.Margins.Left)
         Assert.Equal(30D, CType(RibbonItem("RNBMarginsTop"), C1.Win.C1Ribbon.RibbonNumericBox).Value)
+        Assert.Equal(Cursors.Default, mvarWindow.Cursor)
     End Sub
 
     ''' <summary>
@@ -201,6 +202,7 @@ Public Class PrintTests
         Next
         Assert.True(MyColours.Count > 10, MyColours.Count.ToString())
         Assert.True(BottomMarginIsBlank(MyPage, MyMargin))
+        Assert.Equal(Cursors.Default, mvarWindow.Cursor)
     End Sub
 
     ''' <summary>The chart prints whole on its page, and stands where it stood in its panel after the print (issue 51).</summary>
