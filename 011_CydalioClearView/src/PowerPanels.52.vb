@@ -109,7 +109,7 @@ Partial Public Class PowerPanels
                     Case Constants.LanguageEnum.Telugu
                         mvarCulture = New Globalization.CultureInfo("te-IN")
                     Case Constants.LanguageEnum.Serbian
-                        mvarCulture = New Globalization.CultureInfo("sr-SP")
+                        mvarCulture = New Globalization.CultureInfo("sr-Latn-RS")
                     Case Constants.LanguageEnum.Ukrainian
                         mvarCulture = New Globalization.CultureInfo("uk-UA")
                     Case Constants.LanguageEnum.Arabic

@@ -137,4 +137,20 @@ Public Class ApplicationMenuTests
         End Try
     End Sub
 
+    ''' <summary>File > Help > Serbian sets the language as the other languages do, through a Serbian culture the platform knows.</summary>
+    <Fact>
+    Public Sub HelpSerbianSetsTheSerbianLanguage()
+        Dim MyWindow As PowerPanels = NewWindow()
+        Dim MyLanguages As RibbonToggleGroup = Item(Of RibbonToggleGroup)(MyWindow, "menuHelp_LanguageButtonGroup")
+        Try
+            MyLanguages.Items.Cast(Of RibbonItem)().Single(Function(b) b.Text = "Serbian").PerformClick()
+            Assert.Equal(LanguageEnum.Serbian, MyWindow.Languages)
+            Assert.Equal(CInt(LanguageEnum.Serbian), MyLanguages.SelectedItem)
+        Finally
+            MyLanguages.Items.Cast(Of RibbonItem)().Single(Function(b) b.Text = "English").PerformClick()
+            MyWindow.Hide()
+            MyWindow.Dispose()
+        End Try
+    End Sub
+
 End Class
