@@ -121,7 +121,9 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' A measure's Remove item: the pivot table's cells lose its distribution's colours, its entry
-    ''' leaves the selected measure's list and, when it was the chosen measure, none is chosen.
+    ''' leaves the selected measure's list and, when it was the chosen measure, none is chosen. Each
+    ''' pick makes a new copy of the measure and the list keeps the entry of the first, so the chosen
+    ''' measure is matched by its UniqueName and its own distribution's colours go too.
     ''' </summary>
     Private Sub OnRemoveDistribution(ByVal MySender As Object, ByVal e As System.EventArgs)
         Dim MyButton As RibbonButton = TryCast(MySender, RibbonButton)
@@ -131,7 +133,9 @@ Partial Public Class PowerPanels
         For Each MyItem As RibbonItem In RSBDistributionSelected.Items.Cast(Of RibbonItem)().Where(Function(i) i.Tag Is MyPivotMeasure).ToList()
             RSBDistributionSelected.Items.Remove(MyItem)
         Next
-        If RSBDistributionSelected.Tag Is MyPivotMeasure Then
+        Dim MyChosen As PivotMeasure = TryCast(RSBDistributionSelected.Tag, PivotMeasure)
+        If MyChosen IsNot Nothing AndAlso MyChosen.Measure.UniqueName = MyPivotMeasure.Measure.UniqueName Then
+            If Me.PivotTable IsNot Nothing AndAlso MyChosen IsNot MyPivotMeasure Then Me.PivotTable.DoThisOperation(PivotTableOperations.Distribution_Remove, MyChosen)
             RSBDistributionSelected.Tag = Nothing
             RSBDistributionSelected.Text = "(none)"
         End If

@@ -67,6 +67,8 @@ Public Class DistributionRibbonTests
         Dim MyItems As List(Of C1.Win.C1Ribbon.RibbonItem) = Me.DistributionTabItems(FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().Tabs.Cast(Of C1.Win.C1Ribbon.RibbonTab)().First(Function(t) t.Name = "RTDistributionAnalysis"))
         Dim MySelected As C1.Win.C1Ribbon.RibbonSplitButton = CType(MyItems.Single(Function(i) i.Name = "RBDistributionSelected"), C1.Win.C1Ribbon.RibbonSplitButton)
         Me.ChooseTheMeasureInItsDialog(MySelected)
+        ' picked again: a new copy of the measure is chosen and run, and its list entry stays the first copy's
+        Me.ChooseTheMeasureInItsDialog(MySelected)
         MyItems.Single(Function(i) i.Name = "RBDistributionRun").PerformClick()
         Dim MyRows As Integer() = Enumerable.Range(MyTable.Rows.Fixed, MyTable.Rows.Count - MyTable.Rows.Fixed).ToArray()
         Assert.All(MyRows, Sub(r) Assert.NotNull(MyTable.GetCellStyle(r, MyTable.Cols.Fixed)))
@@ -77,6 +79,7 @@ Public Class DistributionRibbonTests
         Assert.Equal("(none)", MySelected.Text)
         Assert.Null(mvarWindow.DistributionAnalysis)
         Assert.Empty(MySelected.Items.OfType(Of C1.Win.C1Ribbon.RibbonMenu)())
+        Assert.False(MyItems.Single(Function(i) i.Name = "RBDistributionRun").Enabled)
     End Sub
 
     <Fact>
