@@ -296,15 +296,25 @@ Partial Public Class SolutionSource
         mvarPPCopyObject = Nothing
     End Sub
 
+    ''' <summary>
+    ''' The node of the cut item leaves the tree and its item its folder's list. Both are found by the
+    ''' item's place on disk: a Refresh between the cut and the paste gave them new objects.
+    ''' </summary>
     Private Sub RemoveTaggedNode(ByVal MyNodes As TreeNodeCollection, ByVal MyTag As Object)
         For Each MyNode As TreeNode In MyNodes
-            If MyNode.Tag Is MyTag Then
+            If MyNode.Tag IsNot Nothing AndAlso MyNode.Tag.GetType() Is MyTag.GetType() AndAlso String.Equals(ItemLocation(MyNode.Tag), ItemLocation(MyTag), StringComparison.OrdinalIgnoreCase) Then
+                If TypeOf MyNode.Tag Is SolutionFile Then CType(MyNode.Tag, SolutionFile).SolutionFolder.SolutionFiles.Remove(CType(MyNode.Tag, SolutionFile)) Else CType(MyNode.Tag, SolutionFolder).Parent.SolutionFolders.Remove(CType(MyNode.Tag, SolutionFolder))
                 MyNode.Remove()
                 Exit Sub
             End If
             RemoveTaggedNode(MyNode.Nodes, MyTag)
         Next
     End Sub
+
+    ''' <summary>A report file's full name or a folder's location.</summary>
+    Private Shared Function ItemLocation(ByVal MyItem As Object) As String
+        Return IO.Path.GetFullPath(If(TypeOf MyItem Is SolutionFile, CType(MyItem, SolutionFile).FullName, CType(MyItem, SolutionFolder).DisplayLocation))
+    End Function
 #End Region ' Menu Paste
 
 #End Region ' Shortcuts Menu Handlings

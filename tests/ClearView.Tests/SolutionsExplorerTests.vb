@@ -192,11 +192,15 @@ Public Class SolutionsExplorerTests
 
             ' A cut file and a cut folder move: each goes from its old place, on disk and in the tree.
             ClickMenu(Node(MyName, "Reports", "Renamed", "Saved"), "Cut")
+            ' a Refresh between the cut and the paste gives the folder, its list and its nodes new objects
+            ClickMenu(Node(MyName, "Reports"), "Refresh")
+            Assert.Equal({"Saved"}, Texts(Node(MyName, "Reports", "Renamed")))
             ClickMenu(Node(MyName, "Reports", "Made"), "Paste")
             Assert.True(File.Exists(Path.Combine(MyReports, "Made", "Saved.Cydalio")))
             Assert.False(File.Exists(Path.Combine(MyReports, "Renamed", "Saved.Cydalio")))
             Assert.Equal({"Inner", "Saved"}, Texts(Node(MyName, "Reports", "Made")))
             Assert.Empty(Texts(Node(MyName, "Reports", "Renamed")))
+            Assert.Empty(CType(Node(MyName, "Reports", "Renamed").Tag, SolutionFolder).SolutionFiles)
             ClickMenu(Node(MyName, "Reports", "Made", "Inner"), "Cut")
             ClickMenu(Node(MyName, "Reports", "Renamed"), "Paste")
             Assert.False(Directory.Exists(Path.Combine(MyReports, "Made", "Inner")))
