@@ -258,17 +258,46 @@ Partial Public Class SheetSource
     End Sub
 
     ''' <summary>
-    ''' The graph of the query, in a new panel of the current group when MyCreatePanel.
+    ''' The graph of the query, in a new panel of the current group when MyCreatePanel. The all-measures query (no
+    ''' UniqueName, the measures in its Tag) lets the user tick the pivot table's measures: one ticked measure is charted
+    ''' alone, two or more in one chart; Cancel or nothing ticked adds no panel.
     ''' </summary>
     Public Overrides Sub AddPivotGraph2dMore(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraphQuery, Optional ByVal MyCreatePanel As Boolean = False)
+        If MyPivotGraphQuery Is Nothing OrElse mvarOwnerDocument Is Nothing Then Exit Sub
+        If Not String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName) Then
+            If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
+            Me.AddPivotGraph2d(MyPivotGraphQuery)
+            Exit Sub
+        End If
+        Dim MyPanel As SmartPanel = mvarOwnerDocument.GetPanelByID(MyPivotGraphQuery.PanelID)
+        If MyPanel Is Nothing OrElse MyPanel.Controls.Count <= 0 OrElse Not TypeOf MyPanel.Controls(0) Is Cydalio.Win.OLAP.PivotTable Then Exit Sub
+        Dim MyPivotTable As Cydalio.Win.OLAP.PivotTable = CType(MyPanel.Controls(0), Cydalio.Win.OLAP.PivotTable)
+        Dim MyPivotMeasures As Cydalio.Olap.Data.PivotMeasures = Nothing
+        Using MyDialog As New DialogSelectPivotGraph2DMeasures(Me.ColorSchema)
+            MyDialog.Initialise(Me.ImageList16, MyPivotTable.PivotData.PivotMeasures)
+            MyDialog.ShowDialog(Me)
+            If MyDialog.DialogOk Then MyPivotMeasures = MyDialog.PivotMeasures
+        End Using
+        Dim MyPivotGraphSetting As Cydalio.Common.Graph.PivotGraphSetting = GetPivotGraphSetting(Cydalio.Solutions.CurrentMemberGraphType.PowerGraph)
+        If MyPivotMeasures Is Nothing OrElse MyPivotMeasures.Count = 0 OrElse MyPivotGraphSetting Is Nothing Then Exit Sub
         If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
-        Me.AddPivotGraph2d(MyPivotGraphQuery)
+        Dim MyPivotGraph As Cydalio.Win.OLAP.PivotGraph = MyPivotTable.GetPivotGraph(CType(MyPivotGraphSetting.Clone(), Cydalio.Common.Graph.PivotGraphSetting), MyPivotMeasures, New Cydalio.Olap.Data.PivotMeasures)
+        If MyPivotGraph Is Nothing Then Exit Sub
+        MyPivotGraph.ImageList16 = Me.ImageList16
+        MyPivotGraph.Initialise()
+        MyPivotGraph.SetOwnerPanel(mvarCurrentPanel)
+        mvarCurrentPanel.Controls.Add(MyPivotGraph)
+        MyPivotGraph.ExecuteQuery()
+        MyPivotGraph.Refresh()
+        SetReportLayout_Free()
     End Sub
 
     ''' <summary>
-    ''' The 3D graph of the query, in a new panel of the current group when MyCreatePanel.
+    ''' The 3D graph of the query, in a new panel of the current group when MyCreatePanel. The all-measures query (no
+    ''' UniqueName) charts nothing in 3D, so it adds no panel.
     ''' </summary>
     Public Overrides Sub AddPivotGraph3dMore(ByVal MyPivotGraphQuery As Cydalio.Solutions.PivotGraph3DQuery, Optional ByVal MyCreatePanel As Boolean = False)
+        If MyPivotGraphQuery Is Nothing OrElse String.IsNullOrEmpty(MyPivotGraphQuery.UniqueName) Then Exit Sub
         If MyCreatePanel Then Me.AddPanel(Me.ActiveViewer)
         Me.AddPivotGraph3d(MyPivotGraphQuery)
     End Sub

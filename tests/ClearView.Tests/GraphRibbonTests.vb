@@ -137,4 +137,37 @@ Public Class GraphRibbonTests
         Assert.NotEmpty(MyGraph.ChartLabels.LabelsCollection.Cast(Of C1.Win.C1Chart.Label)())
     End Sub
 
+    ''' <summary>
+    ''' The face of Pivot Graph 2D, on a pivot of two measures, asks which measures to chart: Cancel adds no panel; the two
+    ''' ticked and accepted are charted in one graph, in a new panel (issue 55).
+    ''' </summary>
+    <Fact>
+    Public Sub ThePivotGraph2DFaceChartsTheMeasuresTickedInItsDialog()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount], [Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Dim MyFace As RibbonSplitButton = RibbonItem(Of RibbonSplitButton)(GroupItems(FindAll(Of C1Ribbon)(mvarWindow).Single()), "RSBPivotGraph2D")
+        Dim MyPanels As Func(Of Integer) = Function() mvarWindow.CurrentSheet.MainPanel.SmartPanelGroups.Cast(Of Cydalio.Win.Controls.SmartPanelViewer)().Sum(Function(v) v.SmartPanels.Count)
+        For Each MyButton As String In {"ButtonCancel", "ButtonOK"}
+            Dim MyTimer As New Timer With {.Interval = 100}
+            mvarAnswers.Add(MyTimer)
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyDialog As DialogSelectPivotGraph2DMeasures = Application.OpenForms.OfType(Of DialogSelectPivotGraph2DMeasures)().FirstOrDefault(Function(f) f.Visible)
+                                         If MyDialog Is Nothing Then Return
+                                         MyTimer.Stop()
+                                         For Each MyItem As ListViewItem In FindAll(Of ListView)(MyDialog).Single().Items
+                                             MyItem.Checked = True
+                                         Next
+                                         FindAll(Of C1StatusBar)(MyDialog).Single().RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = MyButton).PerformClick()
+                                     End Sub
+            MyTimer.Start()
+            MyFace.PerformClick()
+            Assert.False(MyTimer.Enabled)
+            Assert.Equal(If(MyButton = "ButtonOK", 2, 1), MyPanels())
+        Next
+        Dim MySeries As List(Of C1.Win.C1Chart.ChartDataSeries) = mvarWindow.PivotGraph.ChartGroups.Group0.ChartData.SeriesList.Cast(Of C1.Win.C1Chart.ChartDataSeries)().ToList()
+        Assert.Equal(3, MySeries.Count)
+        Assert.All(MySeries, Sub(s) Assert.Equal(2, s.Length))
+    End Sub
+
 End Class
