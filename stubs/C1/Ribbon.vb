@@ -526,9 +526,11 @@ Namespace C1.Win.C1Ribbon
     Public Class RibbonToggleGroup
         Inherits RibbonItemContainer
         Public Sub New()
+            ' before the button's own click: the others are released, a plain button pressed; a toggle button is left
+            ' to its click, which presses it (or releases it when it was pressed)
             AddHandler Strip.ItemClicked, Sub(s, e)
                                               For Each b In Items.OfType(Of RibbonButton)()
-                                                  b.Pressed = b.StripItem Is e.ClickedItem
+                                                  b.Pressed = b.StripItem Is e.ClickedItem AndAlso (b.Pressed OrElse TypeOf b IsNot RibbonToggleButton)
                                               Next
                                           End Sub
         End Sub

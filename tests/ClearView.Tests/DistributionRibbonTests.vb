@@ -231,24 +231,6 @@ Public Class DistributionRibbonTests
         Assert.Equal(New Double() {1, 1, 3, 3, 0, 5, 6, 4, 0, 1}, Enumerable.Range(0, MyCounts.Length).Select(Function(i) CDbl(MyCounts(i))).ToArray())
     End Sub
 
-    ''' <summary>
-    ''' Clicks the ribbon item where the window shows it: the tool strip item at the middle of its laid out bounds, found from
-    ''' the window down through the visible controls at that point (issue 50: a tool bar's hosted strip was on no group).
-    ''' </summary>
-    Private Sub ClickWhereShown(ByVal MyItem As C1.Win.C1Ribbon.RibbonItem)
-        Dim MyStripItem As ToolStripItem = CType(GetType(C1.Win.C1Ribbon.RibbonItem).GetField("StripItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
-        Dim MyPoint As Drawing.Point = MyStripItem.Owner.PointToScreen(New Drawing.Point(MyStripItem.Bounds.X + MyStripItem.Bounds.Width \ 2, MyStripItem.Bounds.Y + MyStripItem.Bounds.Height \ 2))
-        Dim MyControl As Control = mvarWindow
-        Dim MyChild As Control = mvarWindow
-        While MyChild IsNot Nothing
-            MyControl = MyChild
-            MyChild = MyControl.GetChildAtPoint(MyControl.PointToClient(MyPoint), GetChildAtPointSkip.Invisible)
-        End While
-        Assert.IsAssignableFrom(Of ToolStrip)(MyControl)
-        Assert.Same(MyStripItem, CType(MyControl, ToolStrip).GetItemAt(MyControl.PointToClient(MyPoint)))
-        MyStripItem.PerformClick()
-    End Sub
-
     ''' <summary>Executes Quantity by month, picks Quantity on the Distribution Analysis tab, runs it and opens the explorer's Range Data; gives the tab's items.</summary>
     Private Function RunAndOpenTheRangeData() As List(Of C1.Win.C1Ribbon.RibbonItem)
         Me.ExecuteMonthlyQuantities()

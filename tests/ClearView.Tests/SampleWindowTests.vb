@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 Imports Cydalio.ClearView
 Imports Cydalio.Common.Constants
 Imports Cydalio.Solutions
+Imports Xunit
 
 ''' <summary>
 ''' What the tests that open the window's editors and reports share: the main window as ModuleMain.Start makes it once
@@ -82,6 +83,28 @@ Public MustInherit Class SampleWindowTests
         Wait()
         Return mvarWindow.RankTrendTable
     End Function
+
+    ''' <summary>
+    ''' Clicks the ribbon item where the window shows it: the tool strip item at the middle of its laid out bounds, found from
+    ''' the window down through the visible controls at that point (issue 50: a tool bar's hosted strip was on no group).
+    ''' </summary>
+    Protected Sub ClickWhereShown(ByVal MyItem As C1.Win.C1Ribbon.RibbonItem)
+        Dim MyStripItem As ToolStripItem = CType(GetType(C1.Win.C1Ribbon.RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
+        Dim MyPoint As Drawing.Point = MyStripItem.Owner.PointToScreen(New Drawing.Point(MyStripItem.Bounds.X + MyStripItem.Bounds.Width \ 2, MyStripItem.Bounds.Y + MyStripItem.Bounds.Height \ 2))
+        Dim MyControl As Control = mvarWindow
+        Dim MyChild As Control = mvarWindow
+        While MyChild IsNot Nothing
+            MyControl = MyChild
+            MyChild = MyControl.GetChildAtPoint(MyControl.PointToClient(MyPoint), GetChildAtPointSkip.Invisible)
+        End While
+        Assert.IsAssignableFrom(Of ToolStrip)(MyControl)
+        Assert.Same(MyStripItem, CType(MyControl, ToolStrip).GetItemAt(MyControl.PointToClient(MyPoint)))
+        ' issue 54: the strip's own mouse events, as a click there raises them (the strip raises ItemClicked before the item's Click)
+        Dim MyClick As New MouseEventArgs(MouseButtons.Left, 1, MyControl.PointToClient(MyPoint).X, MyControl.PointToClient(MyPoint).Y, 0)
+        For Each MyEvent As String In New String() {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(MyEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyControl, New Object() {MyClick})
+        Next
+    End Sub
 
     Friend Shared Function FindAll(Of T As Control)(ByVal MyParent As Control) As List(Of T)
         Dim MyFound As New List(Of T)

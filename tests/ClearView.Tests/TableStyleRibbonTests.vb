@@ -64,8 +64,13 @@ Public Class TableStyleRibbonTests
         Dim MyBold As RibbonToggleButton = StylesItem(Of RibbonToggleButton)("RGFont", "RBBold")
 
         StylesItem(Of RibbonButton)("RGSelectedField", "RBStlyeAxisRow").PerformClick()
-        MyBold.Checked = True
-        MyBold.PerformClick()
+        ' issue 54: Bold clicked where the Styles tab shows it, its Font group scrolled into view
+        Dim MyRibbon As C1Ribbon = FindAll(Of C1Ribbon)(mvarWindow).Single()
+        MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of RibbonTab)().Single(Function(t) t.Name = "RTStyles")
+        Dim MyFlow As FlowLayoutPanel = FindAll(Of FlowLayoutPanel)(MyRibbon).Single(Function(f) f.Visible)
+        MyFlow.ScrollControlIntoView(MyFlow.Controls.Cast(Of Control)().Single(Function(g) FindAll(Of Label)(g).Any(Function(l) l.Text = "Font")))
+        ClickWhereShown(MyBold)
+        Assert.True(MyBold.Pressed)
         StylesItem(Of RibbonToggleButton)("RGBorder", "RBBorderDouble").PerformClick()
 
         Assert.True(MyTable.GetCellStyle(MyRow, 0).Font.Bold)
