@@ -620,12 +620,13 @@ Namespace C1.Win.C1Ribbon
             End Set
         End Property
         Public Property [ReadOnly] As Boolean
+        ''' <summary>The width of the combo box's text: the box is that and its arrow.</summary>
         Public Property TextAreaWidth As Integer
             Get
-                Return Combo.Width
+                Return Combo.Width - SystemInformation.VerticalScrollBarWidth
             End Get
             Set(value As Integer)
-                Combo.Width = value
+                Combo.Width = value + SystemInformation.VerticalScrollBarWidth
             End Set
         End Property
         Public Property ListWidth As Integer
@@ -831,13 +832,19 @@ Namespace C1.Win.C1Ribbon
                 mLabel.Visible = Not String.IsNullOrEmpty(value)
             End Set
         End Property
+        ''' <summary>The width of the editor's text: the box is that and what stands right of it (a numeric box's spin buttons).</summary>
         Public Property TextAreaWidth As Integer
             Get
-                Return Editor.Width
+                Return Editor.Width - ButtonsWidth
             End Get
             Set(value As Integer)
-                Editor.Width = value
+                Editor.Width = value + ButtonsWidth
             End Set
+        End Property
+        Private ReadOnly Property ButtonsWidth As Integer
+            Get
+                Return Editor.Width - Editor.Controls.Cast(Of Control)().Where(Function(c) TypeOf c IsNot TextBox).Select(Function(c) c.Left).DefaultIfEmpty(Editor.Width).Min()
+            End Get
         End Property
         Protected Sub OnValueChanged(e As EventArgs)
             RaiseEvent ValueChanged(Me, e)

@@ -32,6 +32,13 @@ Public Class PrintTests
         Assert.Equal(118, mvarWindow.CVPageSettings.Margins.Left)
         Assert.Equal(30D, CType(RibbonItem("RNBMarginsTop"), C1.Win.C1Ribbon.RibbonNumericBox).Value)
         Assert.Equal(Cursors.Default, mvarWindow.Cursor)
+        ' issue 54: the margin boxes show their value beside their spin buttons, the header and footer font sizes theirs beside their arrows
+        Dim MyMargins As List(Of NumericUpDown) = FindAll(Of NumericUpDown)(mvarWindow).Where(Function(b) b.Value = 30).ToList()
+        Assert.Equal(4, MyMargins.Count)
+        Assert.All(MyMargins, Sub(b) Assert.InRange(TextRenderer.MeasureText(b.Text, b.Font).Width, 1, b.Controls.Cast(Of Control)().Single(Function(c) TypeOf c IsNot TextBox).Left))
+        Dim MySizes As List(Of ComboBox) = FindAll(Of ComboBox)(mvarWindow).Where(Function(b) b.Text = "8").ToList()
+        Assert.All(MySizes, Sub(b) Assert.InRange(TextRenderer.MeasureText(b.Text, b.Font).Width, 1, b.Width - SystemInformation.VerticalScrollBarWidth))
+        Assert.True(MySizes.Count >= 2)
     End Sub
 
     ''' <summary>
