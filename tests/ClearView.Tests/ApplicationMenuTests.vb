@@ -153,4 +153,30 @@ Public Class ApplicationMenuTests
         End Try
     End Sub
 
+    ''' <summary>Issue 54: the File menu closes after a click on a language of its Help menu, on a click outside it and on Escape.</summary>
+    <Fact>
+    Public Sub TheFileMenuClosesAfterALanguageAClickOutsideItAndEscape()
+        Dim MyWindow As PowerPanels = NewWindow()
+        Try
+            Dim MyStripItem As Func(Of RibbonItem, ToolStripItem) = Function(i) CType(GetType(RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(i), ToolStripItem)
+            Dim MyFile As ToolStripDropDownItem = CType(MyStripItem(SampleWindowTests.FindAll(Of C1Ribbon)(MyWindow).Single().ApplicationMenu), ToolStripDropDownItem)
+            SampleWindowTests.ClickOnStrip(MyFile)
+            SampleWindowTests.ClickOnStrip(MyStripItem(Item(Of RibbonMenu)(MyWindow, "RMHelp")))
+            Assert.True(MyFile.DropDown.Visible)
+            SampleWindowTests.ClickOnStrip(MyStripItem(Item(Of RibbonToggleGroup)(MyWindow, "menuHelp_LanguageButtonGroup").Items.Cast(Of RibbonItem)().Single(Function(b) b.Text = "English")))
+            Assert.False(MyFile.DropDown.Visible)
+
+            ' a button pressed in the window's middle, then Escape, as the message loop hands them on
+            For Each MyMessage As Message In {Message.Create(MyWindow.Handle, &H201, New IntPtr(1), New IntPtr((MyWindow.ClientSize.Height \ 2) << 16 Or MyWindow.ClientSize.Width \ 2)), Message.Create(MyWindow.Handle, &H100, New IntPtr(Keys.Escape), IntPtr.Zero)}
+                SampleWindowTests.ClickOnStrip(MyFile)
+                Assert.True(MyFile.DropDown.Visible)
+                Application.FilterMessage(MyMessage)
+                Assert.False(MyFile.DropDown.Visible)
+            Next
+        Finally
+            MyWindow.Hide()
+            MyWindow.Dispose()
+        End Try
+    End Sub
+
 End Class

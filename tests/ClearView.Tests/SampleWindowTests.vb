@@ -99,10 +99,17 @@ Public MustInherit Class SampleWindowTests
         End While
         Assert.IsAssignableFrom(Of ToolStrip)(MyControl)
         Assert.Same(MyStripItem, CType(MyControl, ToolStrip).GetItemAt(MyControl.PointToClient(MyPoint)))
-        ' issue 54: the strip's own mouse events, as a click there raises them (the strip raises ItemClicked before the item's Click)
-        Dim MyClick As New MouseEventArgs(MouseButtons.Left, 1, MyControl.PointToClient(MyPoint).X, MyControl.PointToClient(MyPoint).Y, 0)
+        ClickOnStrip(MyStripItem)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the tool strip item through its strip's own mouse events at its middle, as a click there raises them (issue 54:
+    ''' the strip raises ItemClicked before the item's Click).
+    ''' </summary>
+    Friend Shared Sub ClickOnStrip(ByVal MyStripItem As ToolStripItem)
+        Dim MyClick As New MouseEventArgs(MouseButtons.Left, 1, MyStripItem.Bounds.X + MyStripItem.Bounds.Width \ 2, MyStripItem.Bounds.Y + MyStripItem.Bounds.Height \ 2, 0)
         For Each MyEvent As String In New String() {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(MyEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyControl, New Object() {MyClick})
+            GetType(Control).GetMethod(MyEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyStripItem.Owner, New Object() {MyClick})
         Next
     End Sub
 
