@@ -485,6 +485,9 @@ Namespace C1.Win.C1Ribbon
         Public Sub New()
             MyBase.New(New ToolStripSplitButton())
         End Sub
+        Protected Sub New(item As ToolStripSplitButton)
+            MyBase.New(item)
+        End Sub
         Public Property Value As Object
     End Class
 
@@ -1070,6 +1073,21 @@ Namespace C1.Win.C1Ribbon
         Inherits RibbonSplitButton
         Public Event SelectedColorChanged As EventHandler
         Private mColor As Color = Color.Empty
+        Public Sub New()
+            MyBase.New(New ColorButton())
+        End Sub
+        ''' <summary>The picker's button: the chosen colour shows as a bar along its bottom, below its caption.</summary>
+        Private Class ColorButton
+            Inherits ToolStripSplitButton
+            Protected Overrides Sub OnPaint(e As PaintEventArgs)
+                MyBase.OnPaint(e)
+                Dim c = DirectCast(Tag, RibbonColorPicker).SelectedColor
+                If c.IsEmpty Then Return
+                Using b As New SolidBrush(c)
+                    e.Graphics.FillRectangle(b, 3, Height - 5, ButtonBounds.Width - 6, 4)
+                End Using
+            End Sub
+        End Class
         Protected Overrides Sub OnClick(e As EventArgs)
             Using dlg As New ColorDialog() With {.Color = If(mColor.IsEmpty, DefaultColor, mColor)}
                 If dlg.ShowDialog() = DialogResult.OK Then SelectedColor = dlg.Color
@@ -1082,7 +1100,7 @@ Namespace C1.Win.C1Ribbon
             End Get
             Set(value As Color)
                 mColor = value
-                StripItem.BackColor = If(value.IsEmpty, SystemColors.Control, value)
+                StripItem.Invalidate()
                 RaiseEvent SelectedColorChanged(Me, EventArgs.Empty)
             End Set
         End Property

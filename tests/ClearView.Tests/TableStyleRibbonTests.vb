@@ -81,6 +81,24 @@ Public Class TableStyleRibbonTests
         Assert.NotEqual(C1.Win.C1FlexGrid.BorderStyleEnum.Double, MyTable.GetCellStyle(MyRow, MyColumn).Border.Style)
     End Sub
 
+    ''' <summary>Issue 54: the Fore Color picker, given the selected field's colour, keeps its caption on the strip's background and shows the colour in a bar beneath it.</summary>
+    <Fact>
+    Public Sub TheForeColorPickerShowsTheFieldsColourBelowItsReadableCaption()
+        ExecuteSampleReport()
+        Dim MyRibbon As C1Ribbon = FindAll(Of C1Ribbon)(mvarWindow).Single()
+        MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of RibbonTab)().Single(Function(t) t.Name = "RTStyles")
+        StylesItem(Of RibbonButton)("RGSelectedField", "RBStlyeAxisRow").PerformClick()
+        Wait()
+        Dim MyPicker As RibbonColorPicker = StylesItem(Of RibbonColorPicker)("RGFont", "RBForeColor")
+        Dim MyItem As ToolStripItem = CType(GetType(RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyPicker), ToolStripItem)
+        Using MyImage As New Bitmap(MyItem.Owner.Width, MyItem.Owner.Height)
+            MyItem.Owner.DrawToBitmap(MyImage, New Rectangle(Point.Empty, MyItem.Owner.Size))
+            Dim MyCaption As Integer() = Enumerable.Range(MyItem.Bounds.Top + 2, MyItem.Height - 8).SelectMany(Function(y) Enumerable.Range(MyItem.Bounds.Left + 2, MyItem.Width - 4).Select(Function(x) MyImage.GetPixel(x, y).ToArgb())).ToArray()
+            Assert.InRange(MyCaption.Count(Function(c) c = MyPicker.SelectedColor.ToArgb()), 1, MyCaption.Length \ 4)
+            Assert.Equal(MyPicker.SelectedColor.ToArgb(), MyImage.GetPixel(MyItem.Bounds.Left + 10, MyItem.Bounds.Bottom - 3).ToArgb())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub APartPickedInTheMoreDialogIsTheOneTheFontRestyles()
         Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteSampleReport()
