@@ -390,8 +390,8 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>Each axis of the table's parser builder with the node of a report file's query that keeps its objects.</summary>
     Private Function QueryAxes(ByVal MyPivotQuery As Cydalio.Solutions.PivotQuery) As Dictionary(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode)
-        Return New Dictionary(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode) From {{mvarParserBuilder.ColumnParser, MyPivotQuery.ColumnAxisNode("AxisMembers")}, {mvarParserBuilder.RowParser, MyPivotQuery.RowAxisNode("AxisMembers")},
-            {mvarParserBuilder.FilterParser, MyPivotQuery.FilterAxisNode("AxisMembers")}, {mvarParserBuilder.SubcubeParser, MyPivotQuery.SubcubeAxisNode("AxisMembers")}}
+        Return New Dictionary(Of Cydalio.OlapParser.Parser, System.Xml.XmlNode) From {{mvarParserBuilder.ColumnParser, MyPivotQuery.AxisMembersNode(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexColumn)}, {mvarParserBuilder.RowParser, MyPivotQuery.AxisMembersNode(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexRow)},
+            {mvarParserBuilder.FilterParser, MyPivotQuery.AxisMembersNode(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexFilter)}, {mvarParserBuilder.SubcubeParser, MyPivotQuery.AxisMembersNode(Cydalio.Olap.Data.PivotAxisIndex.AxisIndexSubcube)}}
     End Function
 
     ''' <summary>Moves the table's query onto another data source's cube and runs it there.</summary>
