@@ -377,13 +377,13 @@ Partial Public Class AdomdPivotTable
     End Function
 
     ''' <summary>
-    ''' The cube's members of the given unique names (each once) take their hierarchy's place on an
+    ''' The cube's measures and members of the given unique names (each once) take their hierarchy's place on an
     ''' axis of the table's query (a function given is applied to them); no member, no change.
     ''' </summary>
     Private Sub SetAxisMembers(ByVal MyHierarchy As Cydalio.Connectors.Olap.Hierarchy, ByVal MyAxis As Cydalio.Olap.Data.PivotAxisIndex, ByVal MyUniqueNames As IEnumerable(Of String), Optional ByVal MyFunction As Cydalio.OlapParser.ParserFunction = Nothing)
         Dim MyObjects As New Cydalio.OlapParser.ParserObjects
         For Each MyUniqueName As String In MyUniqueNames.Distinct()
-            Dim MyMember As Cydalio.Connectors.Olap.Member = CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyUniqueName)
+            Dim MyMember As Object = If(CObj(CType(Me.Cube, Cydalio.Connectors.Olap.Cube).Measures(MyUniqueName)), CType(Me.Cube, Cydalio.Connectors.Olap.Cube).MemberFromUniqueName(MyUniqueName))
             If MyMember IsNot Nothing Then MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyMember))
         Next
         Me.SetAxisObjects(MyHierarchy, MyAxis, MyObjects, MyFunction)

@@ -39,7 +39,7 @@ Public Class DashboardTests
     End Sub
 
     ''' <summary>Clicks the mouse button (1 left, 3 right) at the middle of the bounds on screen, as a user does (xdotool on the display).</summary>
-    Private Shared Sub MouseClick(ByVal MyOwner As Control, ByVal MyBounds As Drawing.Rectangle, ByVal MyButton As Integer)
+    Friend Shared Sub MouseClick(ByVal MyOwner As Control, ByVal MyBounds As Drawing.Rectangle, ByVal MyButton As Integer)
         Dim MyPoint As Drawing.Point = MyOwner.PointToScreen(New Drawing.Point(MyBounds.X + MyBounds.Width \ 2, MyBounds.Y + MyBounds.Height \ 2))
         Process.Start("xdotool", String.Format("mousemove {0} {1} click {2}", MyPoint.X, MyPoint.Y, MyButton)).WaitForExit()
         Wait()

@@ -8,7 +8,7 @@ Imports Xunit
 ''' Exploring a pivot from the window's ribbon and the grid's menus once it shows data (the pivot of two measures by
 ''' product category designed from New Report Olap): Pivot Swap Axis puts the measures on the rows (also once the pivot
 ''' is saved, closed and executed again from the Solutions explorer), and the history's Previous and Next go back to the
-''' first layout and forth to the swapped one, their buttons enabled as the history allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the ribbon's Rows group holds a
+''' first layout and forth to the swapped one, their buttons enabled as the history allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the measure header's menu shows a measure alone and adds another; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
 ''' the member search dialog; Refresh runs the pivot's query again.
 ''' </summary>
@@ -94,6 +94,31 @@ Public Class PivotExploreTests
             ' Both are steps of the history: Previous shows the drilled members again.
             Click("RBHistoryPrevious")
             Assert.Contains("Sales Amount|92,100.00|1,645.00|176.00|1,250.00", Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>Right-clicks the Sales Amount header and clicks the item of that text in its menu, then in its submenu, with the mouse (xdotool).</summary>
+    Private Sub MeasureMenu(ByVal MyText As String, ByVal MySubText As String)
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        DashboardTests.MouseClick(MyTable, MyTable.GetCellRect(0, 1), 3)
+        Dim MyMenu As ContextMenuStrip = CType(Member(MyTable, "PopupMenu"), ContextMenuStrip)
+        Assert.True(MyMenu.Visible)
+        Dim MyItem As ToolStripMenuItem = MyMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = MyText)
+        DashboardTests.MouseClick(MyMenu, MyItem.Bounds, 1)
+        DashboardTests.MouseClick(MyItem.DropDown, MyItem.DropDownItems.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = MySubText).Bounds, 1)
+    End Sub
+
+    ''' <summary>The measure header's menu shows Sales Amount alone (Only in Column) and opens again to add Quantity back (issue 60).</summary>
+    <Fact>
+    Public Sub TheMeasureMenuIsolatesAMeasureAndOpensAgainToAddOne()
+        Try
+            DesignSamplePivot()
+            MeasureMenu("Only in Column", "Sales Amount")
+            Assert.Contains("Bikes|92,100.00", Cells())
+            MeasureMenu("Add Measure", "Quantity")
+            Assert.Contains("Bikes|92,100.00|68", Cells())
         Finally
             Unregister()
         End Try
