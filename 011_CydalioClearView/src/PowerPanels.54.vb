@@ -40,6 +40,14 @@ Partial Public Class PowerPanels
         Dim pivotTable As Cydalio.Win.OLAP.PivotTable
 
         Me.CreatePanelHeaderMenus()
+        ' As New Window and Insert, each header's menu gets items of its own: Mono keeps drawing an
+        ' item moved to another menu in the menu it was first shown in.
+        Me.MenuPastePanel = New ToolStripMenuItem(Nothing, Nothing, Nothing, "MenuPastePanel")
+        Me.MenuPastePanelMembers = New ToolStripMenuItem(Nothing, Nothing, Nothing, "MenuPastePanelMembers")
+        Me.MenuPanelLinks = New ToolStripMenuItem(Nothing, Nothing, Nothing, "MenuPanelLinks")
+        Me.MenuPanelActions = New ToolStripMenuItem(Nothing, Nothing, Nothing, "MenuPanelActions")
+        Me.MenuCopyPanel = New ToolStripMenuItem(Nothing, Nothing, AddressOf Me.OnRBCopyPanel, "MenuCopyPanel")
+        Me.MenuCopyPanelMembers = New ToolStripMenuItem(Nothing, Nothing, AddressOf Me.OnRBCopyPanelMembers, "MenuCopyPanelMembers")
 
         Me.MenuPastePanel.Text = My.Resources.PastePanel
         Me.MenuPastePanelMembers.Text = My.Resources.PastePanelMembers
@@ -78,8 +86,6 @@ Partial Public Class PowerPanels
             Return
         End If
 
-        ' The same menu item objects are added again below. A ToolStripItem belongs to one
-        ' ToolStrip at a time, so adding it moves it here.
         e.Header.PopupMenu.Items.Clear()
 
         ' PreparePanelLinkMenus sets these flags, and the checks after it read them. They must

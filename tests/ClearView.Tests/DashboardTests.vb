@@ -86,6 +86,27 @@ Public Class DashboardTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The headers' menus, opened by real right-clicks one after another, each draw their rows (items moved from the menu
+    ''' shown first were still drawn there, so the next headers' menus showed blank rows, issue 60).
+    ''' </summary>
+    <Fact>
+    Public Sub EveryPanelHeadersMenuDrawsItsRows()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        For Each MyPanel As SmartPanel In {Panels()(0), Panels()(1), Panels()(2), Panels()(0)}
+            Dim MyMenu As ContextMenuStrip = MyPanel.CPHeaders(0).PopupMenu
+            MouseClick(MyPanel, MyPanel.CPHeaders(0).DrawBounds, 3)
+            Using MyImage As New Drawing.Bitmap(MyMenu.Width, MyMenu.Height)
+                MyMenu.DrawToBitmap(MyImage, New Drawing.Rectangle(Drawing.Point.Empty, MyMenu.Size))
+                For Each MyItem As ToolStripMenuItem In MyMenu.Items.OfType(Of ToolStripMenuItem)()
+                    Assert.True(Enumerable.Range(MyItem.Bounds.Top + 4, MyItem.Height - 8).Any(Function(y) Enumerable.Range(MyItem.Bounds.Left + 30, MyItem.Width - 60).Any(Function(x) MyImage.GetPixel(x, y).GetBrightness() < 0.7)), MyItem.Text)
+                Next
+            End Using
+            MyMenu.Close()
+        Next
+    End Sub
+
     <Fact>
     Public Sub NewWindowOpensTheDocumentAsItIsNow()
         PasteIntoDashboard()
