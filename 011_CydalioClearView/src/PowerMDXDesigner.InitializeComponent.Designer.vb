@@ -226,7 +226,7 @@ Partial Class PowerMDXDesigner
         'ButtonCancel
         '
         Me.ButtonCancel.Name = "ButtonCancel"
-        Me.ButtonCancel.Text = "Button Cancel"
+        Me.ButtonCancel.Text = "Cancel"
         '
         'CommandDockLeft
         '
