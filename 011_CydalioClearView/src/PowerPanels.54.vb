@@ -201,7 +201,7 @@ Partial Public Class PowerPanels
         Dim MyLinks As CascadePanels = MySheet.NextCascadePanels(MyPanel)
         If MyLinks Is Nothing Then Return
         For Each MyLink As SmartPanel In MyLinks
-            Dim MyItem As New System.Windows.Forms.ToolStripMenuItem(MyLink.Text)
+            Dim MyItem As New System.Windows.Forms.ToolStripMenuItem(MyLink.CPHeaders(0).Text)
             MyItem.Tag = MyLink
             AddHandler MyItem.Click, Sub(MySender, e) CType(CType(MySender, ToolStripItem).Tag, SmartPanel).Focus()
             Me.MenuPanelLinks.DropDownItems.Add(MyItem)

@@ -105,6 +105,9 @@ Public Class DashboardTests
             End Using
             MyMenu.Close()
         Next
+        ' Panel links names the panels that follow panel 1 by their captions (its rows were blank).
+        Dim MyLinks As ToolStripMenuItem = Panels()(0).CPHeaders(0).PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Name = "MenuPanelLinks")
+        Assert.Equal({"Panel 2", "Panel 3"}, MyLinks.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
     End Sub
 
     <Fact>
