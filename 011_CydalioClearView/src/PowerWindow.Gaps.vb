@@ -88,6 +88,8 @@ Partial Public Class PowerWindow
     ''' (PowerWindow.51 fills another designer's menus.)
     ''' </summary>
     Friend Sub PreparePanelHeaderMenus(ByVal e As Cydalio.Win.Controls.CPHeaderClickEventArgs) Implements ISmartPanel.PreparePanelHeaderMenus
+        ' Each header's menu gets items of its own (Mono keeps drawing an item moved to another menu in the first one).
+        MenuCopyPanel = Nothing
         CreatePanelHeaderMenus()
         If e Is Nothing Then Exit Sub
         MenuCopyPanel.Text = My.Resources.CopyPanel

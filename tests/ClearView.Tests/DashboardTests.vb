@@ -87,27 +87,42 @@ Public Class DashboardTests
     End Sub
 
     ''' <summary>
-    ''' The headers' menus, opened by real right-clicks one after another, each draw their rows (items moved from the menu
-    ''' shown first were still drawn there, so the next headers' menus showed blank rows, issue 60).
+    ''' The headers' menus, opened by real right-clicks one after another, each draw their rows, in the window and in its
+    ''' New Window (items moved from the menu shown first were still drawn there, so the next headers' menus showed blank
+    ''' rows, issue 60).
     ''' </summary>
     <Fact>
     Public Sub EveryPanelHeadersMenuDrawsItsRows()
         mvarWindow.Show()
         Click("RSBNewDashboard")
         For Each MyPanel As SmartPanel In {Panels()(0), Panels()(1), Panels()(2), Panels()(0)}
-            Dim MyMenu As ContextMenuStrip = MyPanel.CPHeaders(0).PopupMenu
-            MouseClick(MyPanel, MyPanel.CPHeaders(0).DrawBounds, 3)
-            Using MyImage As New Drawing.Bitmap(MyMenu.Width, MyMenu.Height)
-                MyMenu.DrawToBitmap(MyImage, New Drawing.Rectangle(Drawing.Point.Empty, MyMenu.Size))
-                For Each MyItem As ToolStripMenuItem In MyMenu.Items.OfType(Of ToolStripMenuItem)()
-                    Assert.True(Enumerable.Range(MyItem.Bounds.Top + 4, MyItem.Height - 8).Any(Function(y) Enumerable.Range(MyItem.Bounds.Left + 30, MyItem.Width - 60).Any(Function(x) MyImage.GetPixel(x, y).GetBrightness() < 0.7)), MyItem.Text)
-                Next
-            End Using
-            MyMenu.Close()
+            DrawsItsRows(MyPanel)
         Next
         ' Panel links names the panels that follow panel 1 by their captions (its rows were blank).
         Dim MyLinks As ToolStripMenuItem = Panels()(0).CPHeaders(0).PopupMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Name = "MenuPanelLinks")
         Assert.Equal({"Panel 2", "Panel 3"}, MyLinks.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+        Click("RSBNewWindow")
+        Dim MyWindow As PowerWindow = Application.OpenForms.OfType(Of PowerWindow)().Single()
+        Try
+            For Each MyPanel As SmartPanel In MyWindow.CurrentSheet.MainPanel.SmartPanelGroups.Cast(Of SmartPanelViewer)().SelectMany(Function(v) v.SmartPanels.Cast(Of SmartPanel)()).Take(2)
+                DrawsItsRows(MyPanel)
+            Next
+        Finally
+            MyWindow.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Right-clicks the panel's header (xdotool) and finds text drawn in each item's row of the menu that opens.</summary>
+    Private Shared Sub DrawsItsRows(ByVal MyPanel As SmartPanel)
+        Dim MyMenu As ContextMenuStrip = MyPanel.CPHeaders(0).PopupMenu
+        MouseClick(MyPanel, MyPanel.CPHeaders(0).DrawBounds, 3)
+        Using MyImage As New Drawing.Bitmap(MyMenu.Width, MyMenu.Height)
+            MyMenu.DrawToBitmap(MyImage, New Drawing.Rectangle(Drawing.Point.Empty, MyMenu.Size))
+            For Each MyItem As ToolStripMenuItem In MyMenu.Items.OfType(Of ToolStripMenuItem)()
+                Assert.True(Enumerable.Range(MyItem.Bounds.Top + 4, MyItem.Height - 8).Any(Function(y) Enumerable.Range(MyItem.Bounds.Left + 30, MyItem.Width - 60).Any(Function(x) MyImage.GetPixel(x, y).GetBrightness() < 0.7)), MyItem.Text)
+            Next
+        End Using
+        MyMenu.Close()
     End Sub
 
     <Fact>
