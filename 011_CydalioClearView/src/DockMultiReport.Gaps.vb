@@ -33,6 +33,8 @@ Partial Public Class DockMultiReport
         MySource.SaveDocument()
         MySource.ReportSheets.Clear()
         mvarSolutionFile = MySource
+        ' The save has ended as a run does: the status bar shows the document under its file's name.
+        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.Completed, Nothing)
     End Sub
 
     ''' <summary>

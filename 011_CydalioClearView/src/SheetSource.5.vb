@@ -178,6 +178,9 @@ Partial Public Class SheetSource
 
                     SetReportLayout_Free()
 
+                    ' The chart's panel shows its results: the status bar and ribbon follow it.
+                    OnSmartPanelEventHandler(mvarCurrentPanel, CVSmartPanelEvents.CVOLAPResults, Nothing)
+
                 End If
 
             Case MyPanel.Controls(0).GetType() Is GetType(RankTrendTable) OrElse _

@@ -290,6 +290,7 @@ Partial Public Class SheetSource
         MyPivotGraph.ExecuteQuery()
         MyPivotGraph.Refresh()
         SetReportLayout_Free()
+        OnSmartPanelEventHandler(mvarCurrentPanel, CVSmartPanelEvents.CVOLAPResults, Nothing)
     End Sub
 
     ''' <summary>

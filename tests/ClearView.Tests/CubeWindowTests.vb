@@ -196,9 +196,9 @@ Public MustInherit Class CubeWindowTests
 
     ''' <summary>
     ''' Saves the window's report with Save, named after the source, into the personal solution's first folder, and closes
-    ''' it; gives the search of the report's node in the Solutions explorer.
+    ''' it (unless MyClose is False); gives the search of the report's node in the Solutions explorer.
     ''' </summary>
-    Protected Function SaveAndClose() As Func(Of TreeNode)
+    Protected Function SaveAndClose(Optional ByVal MyClose As Boolean = True) As Func(Of TreeNode)
         WithDialog(Of DialogSave)(AddressOf CType(Member(mvarWindow, "RBSave"), RibbonButton).PerformClick,
             Sub(d)
                 Member(d, "txtName").Text = mvarSourceName
@@ -207,7 +207,7 @@ Public MustInherit Class CubeWindowTests
                 Raise(d.tvLocation, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(MySolution.Nodes.Cast(Of TreeNode)().First(Function(n) TypeOf n.Tag Is SolutionFolder), MouseButtons.Left, 1, 2, 2))
                 Member(d, "ButtonOK").PerformClick()
             End Sub)
-        CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
+        If MyClose Then CType(Member(mvarWindow, "RBCloseActiveDocument"), RibbonButton).PerformClick()
         Return Function() FindNode(Explorer().Nodes, Function(n) TypeOf n.Tag Is SolutionFile AndAlso n.Text = mvarSourceName)
     End Function
 

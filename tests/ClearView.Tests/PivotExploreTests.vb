@@ -10,7 +10,7 @@ Imports Xunit
 ''' is saved, closed and executed again from the Solutions explorer), and the history's Previous and Next go back to the
 ''' first layout and forth to the swapped one, their buttons enabled as the history allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the measure header's menu shows a measure alone and adds another; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
-''' the member search dialog; Refresh runs the pivot's query again.
+''' the member search dialog; Refresh runs the pivot's query again; the status bar follows the report.
 ''' </summary>
 Public Class PivotExploreTests
     Inherits CubeWindowTests
@@ -54,6 +54,34 @@ Public Class PivotExploreTests
             Assert.Contains("Bikes|92,100.00|68", Cells())
             Click("RBPivotSwapAxis")
             Assert.Contains("Sales Amount|92,100.00|1,821.00|1,250.00", Cells())
+        Finally
+            If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The status bar shows the report's file, server, database, cube and result size once it has run, once it is saved,
+    ''' once Pivot Graph 2D has added its chart (whose panel has no cube) and once the report, all closed, opens again by a
+    ''' double-click in the Solutions explorer, as a switch of document tabs shows them.
+    ''' </summary>
+    <Fact>
+    Public Sub TheStatusBarFollowsTheReportAsItRunsIsSavedGetsAChartAndOpensAgain()
+        Dim MyPath As String = Nothing
+        Dim MyBar As Func(Of String()) = Function() {"DocumentLabel", "SBPanelServer", "SBPanelDatabase", "SBPanelCube", "SBPanelInfo"}.Select(Function(n) CType(Member(mvarWindow, n), RibbonItem).Text).ToArray()
+        Try
+            DesignSamplePivot()
+            Assert.Equal({"(No document)", "SampleCube.xml", "Sales Sample", "Sales", "Rows: 3 ,Columns: 2 ,Cells: 6"}, MyBar())
+            Dim MyReport As Func(Of TreeNode) = SaveAndClose(False)
+            MyPath = CType(MyReport().Tag, Cydalio.Solutions.SolutionFile).FullName
+            Assert.Equal({mvarSourceName, "SampleCube.xml", "Sales Sample", "Sales", "Rows: 3 ,Columns: 2 ,Cells: 6"}, MyBar())
+            WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+            Wait()
+            Assert.Equal({mvarSourceName, "(No server)", "(No database)", "(No cube)", ""}, MyBar())
+            CType(Member(mvarWindow, "RBCloseAllDocuments"), RibbonButton).PerformClick()
+            Raise(Explorer(), "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(MyReport(), MouseButtons.Left, 2, 2, 2))
+            Wait()
+            Assert.Equal({mvarSourceName, "SampleCube.xml", "Sales Sample", "Sales", "Rows: 3 ,Columns: 2 ,Cells: 6"}, MyBar())
         Finally
             If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
             Unregister()

@@ -538,16 +538,20 @@ Namespace Global.Cydalio.ClearView
                         SetCellActionsEnabled(True)
                     End If
 
+                ' The table's run has ended: its document is told how, and sets the status bar again.
                 Case PivotTableEvents.ExecutionCompleted
                     SetPanelProgress(My.Resources.Ready, False)
+                    MyDocument.OwnerDocument.OnRaiseCurrentEvent(CVDocumentEvents.Completed, Nothing)
 
                 Case PivotTableEvents.ExecutionError
                     If Not IsDocumentChanged Then
                         InitialiseRibbon()
                     End If
+                    MyDocument.OwnerDocument.OnRaiseCurrentEvent(CVDocumentEvents.Failed, Nothing)
 
                 Case PivotTableEvents.ExecutionCancelled
                     SetPanelProgress(My.Resources.Ready, False)
+                    MyDocument.OwnerDocument.OnRaiseCurrentEvent(CVDocumentEvents.Cancelled, Nothing)
 
                 Case PivotTableEvents.Refresh
                     SetPanelProgress(My.Resources.Refreshing & "...", True)
