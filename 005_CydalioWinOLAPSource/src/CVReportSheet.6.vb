@@ -113,4 +113,9 @@ Partial Public MustInherit Class CVReportSheet
 
     End Sub
 
+    ''' <summary>A click into a panel's content gives it the focus: the panel becomes current, as by a header click.</summary>
+    Protected Overridable Sub SmartPanel_Enter(ByVal MySender As Object, ByVal e As System.EventArgs)
+        OnSmartPanelChanged(MySender, e)
+    End Sub
+
 End Class

@@ -206,6 +206,7 @@ Partial Public MustInherit Class CVReportSheet
             AddHandler iSmartPanel.BusyClick, AddressOf OnSmartPanelBusyClick
             AddHandler iSmartPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
             AddHandler iSmartPanel.PanelChanged, AddressOf OnSmartPanelChanged
+            AddHandler iSmartPanel.Enter, AddressOf SmartPanel_Enter
 
             iSmartPanel.Visible = True
 

@@ -215,13 +215,16 @@ Partial Public Class SheetSource
                 ' The old panel is redrawn without its children, and the new one is redrawn with
                 ' them.
                 mvarCurrentPanel.Invalidate(False)
+                mvarCurrentPanel.IsActive = False
                 mvarCurrentPanel = CType(MySender, Win.Controls.SmartPanel)
+                mvarCurrentPanel.IsActive = True
                 mvarCurrentPanel.Invalidate(True)
                 OnSmartPanelEventHandler(mvarCurrentPanel, CVSmartPanelEvents.Changed, Nothing)
             End If
         Else
             ' With no current panel yet, the sender becomes current without any name check.
             mvarCurrentPanel = CType(MySender, Win.Controls.SmartPanel)
+            mvarCurrentPanel.IsActive = True
             mvarCurrentPanel.Invalidate(True)
             OnSmartPanelEventHandler(mvarCurrentPanel, CVSmartPanelEvents.Changed, Nothing)
         End If

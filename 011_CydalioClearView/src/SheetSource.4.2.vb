@@ -99,7 +99,7 @@ Partial Public Class SheetSource
         End If
 
         ' The first remaining panel is made active by raising its Enter handler directly.
-        OnSmartPanelChanged(PV.SmartPanels(0), EventArgs.Empty)
+        SmartPanel_Enter(PV.SmartPanels(0), EventArgs.Empty)
 
     End Sub
     Public Overrides ReadOnly Property PivotGraphSettings() As Cydalio.Common.Graph.PivotGraphSettings

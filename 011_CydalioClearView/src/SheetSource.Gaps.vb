@@ -234,6 +234,7 @@ Partial Public Class SheetSource
         AddHandler myPanel.BusyClick, AddressOf OnSmartPanelBusyClick
         AddHandler myPanel.ErrorClick, AddressOf OnSmartPanelErrorClick
         AddHandler myPanel.PanelChanged, AddressOf OnSmartPanelChanged
+        AddHandler myPanel.Enter, AddressOf SmartPanel_Enter
         MyViewer.SmartPanels.Add(myPanel)
         If MyViewer.SmartPanels.Count > 1 Then MyViewer.ArrangePanels()
         OnSmartPanelChanged(myPanel, EventArgs.Empty)

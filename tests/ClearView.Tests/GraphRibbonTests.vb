@@ -80,6 +80,33 @@ Public Class GraphRibbonTests
         Assert.All(MySeries, Sub(s) Assert.Equal(1, s.Y.Length))
     End Sub
 
+    ''' <summary>
+    ''' A real click into a panel's content makes it current, as a click on its header does: into the pivot's cells beside
+    ''' its chart, then into the chart; the status bar shows the current panel's cube and its header is the one marked.
+    ''' </summary>
+    <Fact>
+    Public Sub AClickIntoAPanelsContentMakesThatPanelCurrent()
+        Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
+        Dim MyPivotPanel As Cydalio.Win.Controls.SmartPanel = mvarWindow.CurrentPanel
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        Dim MyCube As RibbonLabel = FindAll(Of C1StatusBar)(mvarWindow).Single().LeftPaneItems.OfType(Of RibbonLabel)().Single(Function(l) l.Name = "SBPanelCube")
+        RibbonItem(Of RibbonSplitButton)(GroupItems(MyRibbon), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Wait()
+        Dim MyChartPanel As Cydalio.Win.Controls.SmartPanel = mvarWindow.CurrentPanel
+        Assert.NotSame(MyPivotPanel, MyChartPanel)
+
+        DashboardTests.MouseClick(MyTable, MyTable.GetCellRect(MyTable.Rows.Fixed, 0), 1)
+        Assert.Same(MyPivotPanel, mvarWindow.CurrentPanel)
+        Assert.Equal("Sales", MyCube.Text)
+        Assert.True(MyPivotPanel.IsActive)
+        Assert.False(MyChartPanel.IsActive)
+
+        DashboardTests.MouseClick(MyChartPanel.Controls(0), MyChartPanel.Controls(0).ClientRectangle, 1)
+        Assert.Same(MyChartPanel, mvarWindow.CurrentPanel)
+        Assert.True(MyChartPanel.IsActive)
+        Assert.False(MyPivotPanel.IsActive)
+    End Sub
+
     <Fact>
     Public Sub TheSurfaceToggleMakesTheChartedMeasures3DGraphASurface()
         Dim MyRibbon As C1Ribbon = ExecuteSampleReport()
