@@ -110,7 +110,7 @@ Partial Public Class PowerPanels
                     Me.SBPanelServer.Text = pivotCube.Server.Name
                     Me.SBPanelDatabase.Text = pivotCube.Database.Name
                     Me.SBPanelCube.Text = pivotCube.Name
-                    Me.SBPanelCube.ToolTip = pivotTbl.QueryDataSource.DisplayName
+                    If pivotTbl.QueryDataSource IsNot Nothing Then Me.SBPanelCube.ToolTip = pivotTbl.QueryDataSource.DisplayName
 
                     Dim pvtData As PivotData
                     pvtData = CType(pivotTbl.PivotData, PivotData)
