@@ -211,12 +211,15 @@ Namespace C1.Win.C1Ribbon
         End Sub
 
         Protected Overridable Sub OnClick(e As EventArgs)
-            ' a command of the application menu, in a submenu or tool bar of it too, closes the menu first, as a menu does
-            Dim top = Me
-            While top.mParent IsNot Nothing
-                top = top.mParent
+            ' a command of a list (the application menu too), in a submenu or tool bar of it too (a toggle group's own strip,
+            ' which the list does not close after its click), closes the list and the lists it opened from first, as a menu does
+            Dim top As RibbonItem = Nothing
+            Dim p = mParent
+            While p IsNot Nothing
+                If TypeOf p Is RibbonDropDownBase Then top = p
+                p = p.mParent
             End While
-            If TypeOf top Is RibbonApplicationMenu AndAlso TypeOf StripItem IsNot ToolStripDropDownButton Then DirectCast(top.StripItem, ToolStripDropDownItem).HideDropDown()
+            If top IsNot Nothing AndAlso TypeOf StripItem IsNot ToolStripDropDownButton Then DirectCast(top.StripItem, ToolStripDropDownItem).HideDropDown()
             RaiseEvent Click(Me, e)
             Dim r = Ribbon
             If r IsNot Nothing Then r.OnRibbonEvent(New RibbonEventArgs(RibbonEventType.Click, Me))

@@ -197,4 +197,35 @@ Public Class GraphRibbonTests
         Assert.All(MySeries, Sub(s) Assert.Equal(2, s.Length))
     End Sub
 
+    ''' <summary>Opens the Graph tab's Gridlines list, then its Primary Horizontal Axis list, with real clicks; gives both.</summary>
+    Private Function OpenHorizontalGridLines() As ToolStripDropDownItem()
+        Dim MyRibbon As C1Ribbon = FindAll(Of C1Ribbon)(mvarWindow).Single()
+        Dim MyGridLines As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphGridLines")
+        Dim MyLists As ToolStripDropDownItem() = {MyGridLines, RibbonItem(Of RibbonMenu)(MyGridLines.Items.Cast(Of RibbonItem)(), "RMGrildLinesX")}.Select(Function(m) CType(StripItem(m), ToolStripDropDownItem)).ToArray()
+        mvarWindow.Show()
+        MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of RibbonTab)().Single(Function(t) t.Name = "RTGraph")
+        ' the tab's scroll bar brings the Gridlines group into view
+        CType(MyLists(0).Owner.Parent.Parent, ScrollableControl).ScrollControlIntoView(MyLists(0).Owner.Parent)
+        For Each MyList As ToolStripDropDownItem In MyLists
+            DashboardTests.MouseClick(MyList.Owner, MyList.Bounds, 1)
+        Next
+        Assert.True(MyLists(1).DropDown.Visible)
+        Return MyLists
+    End Function
+
+    Private Shared Function StripItem(ByVal MyItem As RibbonItem) As ToolStripItem
+        Return CType(GetType(RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
+    End Function
+
+    ''' <summary>Issue 59: a real click on a toggle of a list opened from another list presses it and closes both lists.</summary>
+    <Fact>
+    Public Sub AClickOnAGridlinesToggleClosesItsListAndTheListItOpenedFrom()
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
+        Dim MyMajor As RibbonToggleButton = RibbonItem(Of RibbonToggleButton)(RibbonItem(Of RibbonToggleGroup)(CType(MyLists(1).Tag, RibbonMenu).Items.Cast(Of RibbonItem)(), "RTGRMGrildLinesX").Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisXMajor")
+        DashboardTests.MouseClick(StripItem(MyMajor).Owner, StripItem(MyMajor).Bounds, 1)
+        Assert.True(MyMajor.Pressed)
+        Assert.False(MyLists(0).DropDown.Visible)
+        Assert.False(MyLists(1).DropDown.Visible)
+    End Sub
+
 End Class
