@@ -452,7 +452,36 @@ Namespace C1.Win.C1Ribbon
             MyBase.New(item)
             Items = New RibbonItemCollection(Sub() Items.Fill(item.DropDownItems)) With {.Owner = Me}
             AddHandler item.DropDownItemClicked, Sub(s, e) RaiseEvent DropDownItemClicked(Me, EventArgs.Empty)
+            ' Mono closes neither the application menu nor a list that another list opened from on a click outside them, nor the
+            ' application menu on Escape: while a list of the ribbon is open, a filter of the application's messages closes its chain
+            Dim closer As New MenuCloser With {.Menu = item}
+            AddHandler item.DropDown.Opened, Sub(s, e)
+                                                 If TypeOf item.Owner IsNot ToolStripDropDown Then Application.AddMessageFilter(closer)
+                                             End Sub
+            AddHandler item.DropDown.Closed, Sub(s, e) Application.RemoveMessageFilter(closer)
+            ' a list open while its window is disposed raises no Closed
+            AddHandler item.Disposed, Sub(s, e) Application.RemoveMessageFilter(closer)
         End Sub
+        Private Class MenuCloser
+            Implements IMessageFilter
+            Friend Menu As ToolStripDropDownItem
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                Dim c = Control.FromHandle(m.HWnd)
+                If (m.Msg = &H201 OrElse m.Msg = &H204) AndAlso c IsNot Nothing Then
+                    ' a mouse button pressed outside the menu's button, the menu and its open submenus
+                    Dim p = c.PointToScreen(New Point((m.LParam.ToInt32() << 16) >> 16, m.LParam.ToInt32() >> 16))
+                    If Not Menu.Owner.RectangleToScreen(Menu.Bounds).Contains(p) AndAlso Not OpenMenus(Menu).Any(Function(d) d.Bounds.Contains(p)) Then Menu.HideDropDown()
+                ElseIf m.Msg = &H100 AndAlso CInt(m.WParam) = Keys.Escape AndAlso TypeOf Menu.Tag Is RibbonApplicationMenu Then
+                    Menu.HideDropDown()
+                    Return True
+                End If
+                Return False
+            End Function
+            Private Shared Function OpenMenus(item As ToolStripDropDownItem) As IEnumerable(Of ToolStripDropDown)
+                If Not item.DropDown.Visible Then Return Enumerable.Empty(Of ToolStripDropDown)()
+                Return {item.DropDown}.Concat(item.DropDownItems.OfType(Of ToolStripDropDownItem)().SelectMany(AddressOf OpenMenus))
+            End Function
+        End Class
         Public Event DropDownItemClicked As EventHandler
         ''' <summary>True while the drop-down list is open.</summary>
         Public ReadOnly Property Popup As Boolean
@@ -496,32 +525,6 @@ Namespace C1.Win.C1Ribbon
 
     Public Class RibbonApplicationMenu
         Inherits RibbonMenu
-        ''' <summary>Mono closes a tool strip's drop-down neither on a click outside it nor on Escape: while the menu is open, a filter of the application's messages does.</summary>
-        Public Sub New()
-            Dim closer As New MenuCloser With {.Menu = DirectCast(StripItem, ToolStripDropDownItem)}
-            AddHandler closer.Menu.DropDown.Opened, Sub(s, e) Application.AddMessageFilter(closer)
-            AddHandler closer.Menu.DropDown.Closed, Sub(s, e) Application.RemoveMessageFilter(closer)
-        End Sub
-        Private Class MenuCloser
-            Implements IMessageFilter
-            Friend Menu As ToolStripDropDownItem
-            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-                Dim c = Control.FromHandle(m.HWnd)
-                If (m.Msg = &H201 OrElse m.Msg = &H204) AndAlso c IsNot Nothing Then
-                    ' a mouse button pressed outside the menu's button, the menu and its open submenus
-                    Dim p = c.PointToScreen(New Point((m.LParam.ToInt32() << 16) >> 16, m.LParam.ToInt32() >> 16))
-                    If Not Menu.Owner.RectangleToScreen(Menu.Bounds).Contains(p) AndAlso Not OpenMenus(Menu).Any(Function(d) d.Bounds.Contains(p)) Then Menu.HideDropDown()
-                ElseIf m.Msg = &H100 AndAlso CInt(m.WParam) = Keys.Escape Then
-                    Menu.HideDropDown()
-                    Return True
-                End If
-                Return False
-            End Function
-            Private Shared Function OpenMenus(item As ToolStripDropDownItem) As IEnumerable(Of ToolStripDropDown)
-                If Not item.DropDown.Visible Then Return Enumerable.Empty(Of ToolStripDropDown)()
-                Return {item.DropDown}.Concat(item.DropDownItems.OfType(Of ToolStripDropDownItem)().SelectMany(AddressOf OpenMenus))
-            End Function
-        End Class
         Public Property Win7Look As Boolean
         Public Property UseOffice2007Style As Boolean
         Public Property ColoredButton As ColoredButton

@@ -228,4 +228,13 @@ Public Class GraphRibbonTests
         Assert.False(MyLists(1).DropDown.Visible)
     End Sub
 
+    ''' <summary>Issue 59: a real click outside a list opened from another list closes both lists.</summary>
+    <Fact>
+    Public Sub AClickOutsideTheGridlinesListsClosesBoth()
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
+        DashboardTests.MouseClick(mvarWindow, New Drawing.Rectangle(Drawing.Point.Empty, mvarWindow.ClientSize), 1)
+        Assert.False(MyLists(0).DropDown.Visible)
+        Assert.False(MyLists(1).DropDown.Visible)
+    End Sub
+
 End Class
