@@ -574,6 +574,12 @@ Namespace C1.Win.C1Ribbon
                                                   b.Pressed = b.StripItem Is e.ClickedItem AndAlso (b.Pressed OrElse TypeOf b IsNot RibbonToggleButton)
                                               Next
                                           End Sub
+            ' in a list its buttons stand one under the other, as the list's items do (a flow from top to bottom: Mono sizes an
+            ' empty hosted strip of a vertical stack a pixel wider at each layout, without end); on a ribbon group side by side
+            AddHandler StripItem.OwnerChanged, Sub(s, e)
+                                                   Strip.LayoutStyle = If(TypeOf StripItem.Owner Is ToolStripDropDown, ToolStripLayoutStyle.Flow, ToolStripLayoutStyle.HorizontalStackWithOverflow)
+                                                   If Strip.LayoutStyle = ToolStripLayoutStyle.Flow Then DirectCast(Strip.LayoutSettings, FlowLayoutSettings).FlowDirection = FlowDirection.TopDown
+                                               End Sub
         End Sub
         ''' <summary>The position of the pressed button among the group's buttons (-1 when none); setting it presses that button alone.</summary>
         Public Property SelectedItem As Integer

@@ -237,4 +237,16 @@ Public Class GraphRibbonTests
         Assert.False(MyLists(1).DropDown.Visible)
     End Sub
 
+    ''' <summary>Issue 59: the toggles of a list stand one under the other and the list on the screen.</summary>
+    <Fact>
+    Public Sub TheGridlinesTogglesStandOneUnderAnotherInTheirList()
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
+        Dim MyToggles As List(Of ToolStripItem) = RibbonItem(Of RibbonToggleGroup)(CType(MyLists(1).Tag, RibbonMenu).Items.Cast(Of RibbonItem)(), "RTGRMGrildLinesX").Items.Cast(Of RibbonItem)().Select(AddressOf StripItem).ToList()
+        For i As Integer = 1 To MyToggles.Count - 1
+            Assert.True(MyToggles(i).Bounds.Top >= MyToggles(i - 1).Bounds.Bottom)
+        Next
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(MyLists(1).DropDown.Bounds))
+        MyLists(0).HideDropDown()
+    End Sub
+
 End Class
