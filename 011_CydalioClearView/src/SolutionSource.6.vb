@@ -36,6 +36,19 @@ Partial Public Class SolutionSource
                 e.CancelEdit = True
         End Select
 
+        ' Mono begins the edit at the press of a click on the selected node, so a double-click's second press fell
+        ' into the edit box; as on Windows, the edit waits out the double-click time and a double-click stops it.
+        If Not e.CancelEdit AndAlso Control.MouseButtons = MouseButtons.Left Then
+            e.CancelEdit = True
+            mvarLabelEditTimer.Interval = SystemInformation.DoubleClickTime
+            mvarLabelEditTimer.Tag = e.Node
+            mvarLabelEditTimer.Start()
+        End If
+    End Sub
+
+    Private Sub mvarLabelEditTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mvarLabelEditTimer.Tick
+        mvarLabelEditTimer.Stop()
+        If Me.LabelEdit AndAlso mvarLabelEditTimer.Tag Is Me.SelectedNode Then Me.SelectedNode.BeginEdit()
     End Sub
 
     Private Sub SolutionSource_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
@@ -132,6 +145,7 @@ Partial Public Class SolutionSource
     End Sub
 
     Private Sub SolutionSource_NodeMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+        mvarLabelEditTimer.Stop()
 
         If e.Button = MouseButtons.Left Then
 

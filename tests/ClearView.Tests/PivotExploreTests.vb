@@ -10,7 +10,8 @@ Imports Xunit
 ''' is saved, closed and executed again from the Solutions explorer), and the history's Previous and Next go back to the
 ''' first layout and forth to the swapped one, their buttons enabled as the history allows; a member's row menu drills it down, a column member's menu collapses it back, each a step of the history; the measure header's menu shows a measure alone and adds another; the ribbon's Rows group holds a
 ''' split button for each row hierarchy, whose items isolate, remove and move it; Find selects the member it finds in
-''' the member search dialog; Refresh runs the pivot's query again; the status bar follows the report.
+''' the member search dialog; Refresh runs the pivot's query again; the status bar follows the report; a double-click on the
+''' report selected in the Solutions explorer opens it.
 ''' </summary>
 Public Class PivotExploreTests
     Inherits CubeWindowTests
@@ -82,6 +83,33 @@ Public Class PivotExploreTests
             Raise(Explorer(), "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(MyReport(), MouseButtons.Left, 2, 2, 2))
             Wait()
             Assert.Equal({mvarSourceName, "SampleCube.xml", "Sales Sample", "Sales", "Rows: 3 ,Columns: 2 ,Cells: 6"}, MyBar())
+        Finally
+            If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A real double-click on the report the explorer selected at Save opens it and begins no rename (issue 66: Mono began
+    ''' the rename at its first press, and the second fell into the edit box); a single click on it then begins one.
+    ''' </summary>
+    <Fact>
+    Public Sub ADoubleClickOnTheSelectedReportOpensItAndAClickOnItRenamesIt()
+        Dim MyPath As String = Nothing
+        Try
+            DesignSamplePivot()
+            Dim MyReport As Func(Of TreeNode) = SaveAndClose(False)
+            MyPath = CType(MyReport().Tag, Cydalio.Solutions.SolutionFile).FullName
+            Assert.Same(MyReport(), Explorer().SelectedNode)
+            CType(Member(mvarWindow, "RBCloseAllDocuments"), RibbonButton).PerformClick()
+            Dim MyPoint As Drawing.Point = Explorer().PointToScreen(New Drawing.Point(MyReport().Bounds.X + 5, MyReport().Bounds.Y + MyReport().Bounds.Height \ 2))
+            Process.Start("xdotool", String.Format("mousemove {0} {1} click --repeat 2 --delay 100 1", MyPoint.X, MyPoint.Y)).WaitForExit()
+            Wait()
+            Assert.False(MyReport().IsEditing)
+            Assert.Equal(mvarSourceName, CType(Member(mvarWindow, "DocumentLabel"), RibbonItem).Text)
+            DashboardTests.MouseClick(Explorer(), MyReport().Bounds, 1)
+            Assert.True(MyReport().IsEditing)
+            MyReport().EndEdit(True)
         Finally
             If MyPath IsNot Nothing Then IO.File.Delete(MyPath)
             Unregister()
