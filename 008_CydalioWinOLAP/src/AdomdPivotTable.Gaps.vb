@@ -118,7 +118,9 @@ Partial Public Class AdomdPivotTable
 
     ''' <summary>
     ''' The pivot data's axes hold the hierarchies of the kept cell set: each cube hierarchy of an
-    ''' axis's members once, on the axis of that index, the axis showing measures marked so (the
+    ''' axis's members once, on the axis of that index, with the levels of its members (the first commit's
+    ''' ExtractInfoFromCellSet, .47.2, added them; the main window's view items show for a hierarchy with levels)
+    ''' and its parser hierarchy's view and visual totals, the axis showing measures marked so (the
     ''' main window's cascade reads them through PrepareHierarchies, the header counts through
     ''' FixedRowCount/FixedColCount, the measures' axis through MeasureAxis), and its size (the
     ''' main window's status bar reads RowCount, ColumnCount and CellCount).
@@ -136,7 +138,12 @@ Partial Public Class AdomdPivotTable
                     If MyMember.UniqueName.StartsWith("[Measures].", StringComparison.OrdinalIgnoreCase) Then mvarPivotData.PivotAxes(MyIndex).IsMeasuresDefined = True
                     Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = AdomdHelper.GetParentHeirarchy(MyCube, MyMember)
                     If MyHierarchy IsNot Nothing AndAlso MyHierarchies(MyHierarchy.UniqueName) Is Nothing Then MyHierarchies.Add(New Cydalio.Olap.Data.PivotHierarchy(MyHierarchy, CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)))
+                    mvarPivotData.GetPivotLevel(MyMember.LevelUniqueName, CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex), True)
                 Next
+            Next
+            For Each MyPivotHierarchy As Cydalio.Olap.Data.PivotHierarchy In MyHierarchies
+                Dim MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy = If(mvarParserBuilder Is Nothing, Nothing, Me.GetAxisParser(CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)).ParserHierarchies(MyPivotHierarchy.UniqueName))
+                If MyParserHierarchy IsNot Nothing Then MyPivotHierarchy.DisplayMode = MyParserHierarchy.DisplayMode : MyPivotHierarchy.VisualTotals = MyParserHierarchy.VisualTotals
             Next
         Next
         ' The result's size: data columns and rows (one row for a one-axis result), header rows and columns.
@@ -597,7 +604,7 @@ Partial Public Class AdomdPivotTable
     ''' <summary>
     ''' The table's operations: its graphs redraw (as the base table asks after each display), a
     ''' distribution analysis is run over the grid or taken off it, a calculated member or set is created, edited or
-    ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed or moved, a hierarchy's set is
+    ''' removed on its axis, a hierarchy of the ribbon's menus is isolated, removed, moved or viewed (members, pivot, visual totals), a hierarchy's set is
     ''' exported to the local object store, a function is put on a hierarchy; the rest go to the base table.
     ''' </summary>
     Public Overrides Sub DoThisOperation(ByVal MyOperation As PivotTableOperations, ByVal MyObject As Object)
@@ -690,6 +697,10 @@ Partial Public Class AdomdPivotTable
                 Me.DoAxisFunctionOperation(MyOperation, MyObject)
             Case PivotTableOperations.IsolateHierarchy, PivotTableOperations.RemoveHierarchy, PivotTableOperations.PositionTopLeft, PivotTableOperations.PositionRightBottom
                 Me.DoHierarchyOperation(MyOperation, TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy))
+            Case PivotTableOperations.HierarchyView_Members, PivotTableOperations.HierarchyView_Pivot
+                Me.OnDisplayHierarchyView(TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy), If(MyOperation = PivotTableOperations.HierarchyView_Pivot, Cydalio.Olap.Data.PivotDisplayMode.Pivot, Cydalio.Olap.Data.PivotDisplayMode.Simple))
+            Case PivotTableOperations.HierarchyView_VisualTotals
+                Me.OnDisplayHierarchyVisualTotals(TryCast(MyObject, Cydalio.Connectors.Olap.Hierarchy))
             Case Else
                 MyBase.DoThisOperation(MyOperation, MyObject)
         End Select

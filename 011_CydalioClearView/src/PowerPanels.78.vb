@@ -172,9 +172,9 @@ Partial Public Class PowerPanels
         If Not MyPivotHierarchy.Hierarchy.IsMeasureHierarchy Then
             NewRibbonSplitButton.Items.Add(New RibbonLabel(ResourcesControl.DimensionViewLabel))
             If MyPivotHierarchy.PivotLevels.Count > 0 Then
-                ' Members and Pivot share a toggle group, so only one can be pressed at a time.
-                ' VisualTotals sits outside the group and toggles on its own. Only VisualTotals
-                ' has its pressed state taken from the current hierarchy.
+                ' Members and Pivot share a toggle group, so only one can be pressed at a time:
+                ' the one of the hierarchy's view. VisualTotals sits outside the group and toggles
+                ' on its own, pressed as the hierarchy's visual totals are.
                 ViewToggleGroup = New RibbonToggleGroup
                 ViewMembersRibbonToggleButton = New RibbonToggleButton
                 ViewPivotRibbonToggleButton = New RibbonToggleButton
@@ -189,6 +189,8 @@ Partial Public Class PowerPanels
                 AddHandler ViewPivotRibbonToggleButton.Click, AddressOf OnMenuViewHierarchyPivot
                 AddHandler ViewVisualTotalsRibbonToggleButton.Click, AddressOf OnMenuViewHierarchyVisualTotals
                 ViewVisualTotalsRibbonToggleButton.Pressed = MyPivotHierarchy.VisualTotals
+                ViewMembersRibbonToggleButton.Pressed = MyPivotHierarchy.DisplayMode = PivotDisplayMode.Simple
+                ViewPivotRibbonToggleButton.Pressed = MyPivotHierarchy.DisplayMode = PivotDisplayMode.Pivot
                 ViewToggleGroup.Items.Add(ViewMembersRibbonToggleButton)
                 ViewToggleGroup.Items.Add(ViewPivotRibbonToggleButton)
                 NewRibbonSplitButton.Items.Add(ViewToggleGroup)

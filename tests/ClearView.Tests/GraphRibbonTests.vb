@@ -213,7 +213,7 @@ Public Class GraphRibbonTests
         Return MyLists
     End Function
 
-    Private Shared Function StripItem(ByVal MyItem As RibbonItem) As ToolStripItem
+    Friend Shared Function StripItem(ByVal MyItem As RibbonItem) As ToolStripItem
         Return CType(GetType(RibbonItem).GetField("StripItem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyItem), ToolStripItem)
     End Function
 

@@ -2,6 +2,7 @@ Imports System.Linq
 Imports System.Windows.Forms
 Imports C1.Win.C1Ribbon
 Imports Cydalio.ClearView
+Imports Cydalio.Olap.Data
 Imports Xunit
 
 ''' <summary>
@@ -236,6 +237,39 @@ Public Class PivotExploreTests
             Assert.Contains(If(MySecond = "Product", "Bikes|2023|52,800.00|39", "2023|Bikes|52,800.00|39"), Cells())
             ClickRowItem(MySecond, "Move Down")
             Assert.Contains(If(MySecond = "Product", "2023|Bikes|52,800.00|39", "Bikes|2023|52,800.00|39"), Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>The toggle of that text in the View section of the Product button's list (Members, Pivot, VisualTotals).</summary>
+    Private Function ViewToggle(ByVal MyText As String) As RibbonToggleButton
+        Dim MyItems As List(Of RibbonItem) = RowButtons().Single(Function(b) b.Text = "Product").Items.Cast(Of RibbonItem)().ToList()
+        Return MyItems.Concat(MyItems.OfType(Of RibbonToggleGroup)().SelectMany(Function(g) g.Items.Cast(Of RibbonItem)())).OfType(Of RibbonToggleButton)().Single(Function(b) b.Text = MyText)
+    End Function
+
+    ''' <summary>Opens the Product button's list by its arrow and clicks the View toggle of that text, with the mouse (xdotool).</summary>
+    Private Sub ClickViewToggle(ByVal MyText As String)
+        Dim MyButton As ToolStripItem = GraphRibbonTests.StripItem(RowButtons().Single(Function(b) b.Text = "Product"))
+        CType(MyButton.Owner.Parent.Parent, ScrollableControl).ScrollControlIntoView(MyButton.Owner.Parent)
+        DashboardTests.MouseClick(MyButton.Owner, New Drawing.Rectangle(MyButton.Bounds.Right - 8, MyButton.Bounds.Y, 8, MyButton.Bounds.Height), 1)
+        Dim MyToggle As ToolStripItem = GraphRibbonTests.StripItem(ViewToggle(MyText))
+        DashboardTests.MouseClick(MyToggle.Owner, MyToggle.Bounds, 1)
+    End Sub
+
+    ''' <summary>Issue 65: the Product button's View toggles show, Members pressed; Pivot sets the hierarchy's view and VisualTotals its visual totals, each running the pivot again.</summary>
+    <Fact>
+    Public Sub TheViewTogglesSetTheHierarchysViewAndVisualTotals()
+        Try
+            DesignSamplePivot()
+            Assert.True(ViewToggle("Members (Single Row/Column)").Pressed)
+            ClickViewToggle("Pivot (Full Structure)")
+            Assert.Equal(PivotDisplayMode.Pivot, mvarWindow.PivotTable.ParserBuilder.RowParser.ParserHierarchies("[Product].[Product]").DisplayMode)
+            Assert.True(ViewToggle("Pivot (Full Structure)").Pressed)
+            ClickViewToggle("VisualTotals")
+            Assert.Contains("VisualTotals", mvarWindow.PivotTable.CommandText)
+            Assert.True(ViewToggle("VisualTotals").Pressed)
+            Assert.Equal({"Category|Sales Amount|Quantity", "Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}, Cells())
         Finally
             Unregister()
         End Try

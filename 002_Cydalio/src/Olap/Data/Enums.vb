@@ -618,6 +618,8 @@ Public Enum PivotDisplayMode
     Table = 2
     Detail = Pivot
     Grid = Simple
+    ' A table whose hierarchies each show in the view set on them (008 OnDisplayHierarchyView); drawn as a pivot.
+    Hidden = 3
 End Enum
 
 ''' <summary>
