@@ -181,6 +181,27 @@ Public Class PivotExploreTests
         End Try
     End Sub
 
+    ''' <summary>Issue 65: Manage in Column's Accept with Quantity cleared shows Sales Amount alone, and the measure header's menu opens again to add Quantity.</summary>
+    <Fact>
+    Public Sub ManageInColumnKeepsTheMeasuresOfItsHeaderMenu()
+        Try
+            DesignSamplePivot()
+            WhenShown(Of Cydalio.Win.OLAP.Source.DialogIsolateMembersMore)(
+                Sub(d)
+                    Dim MyTree As TreeView = CType(Member(d, "tvColumnMembers"), TreeView)
+                    MyTree.SelectedNode = FindNode(MyTree.Nodes, Function(n) n.Text = "Quantity")
+                    Raise(MyTree, "OnKeyDown", New KeyEventArgs(Keys.Space))
+                    CType(Member(d, "ButtonOK"), RibbonButton).PerformClick()
+                End Sub)
+            MeasureMenu("Only in Column", "Manage in Column...")
+            Assert.Equal({"Category|Sales Amount", "Bikes|92,100.00", "Accessories|1,821.00", "Clothing|1,250.00"}, Cells())
+            MeasureMenu("Add Measure", "Quantity")
+            Assert.Equal({"Category|Sales Amount|Quantity", "Bikes|92,100.00|68", "Accessories|1,821.00|69", "Clothing|1,250.00|25"}, Cells())
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RefreshRunsThePivotAgain()
         Try

@@ -72,7 +72,8 @@ Partial Public Class DialogIsolateMembersMore
 
     ''' <summary>
     ''' Writes the trees into the builder: on the rows, the columns and the filter axis, each
-    ''' hierarchy takes its checked members (and calculated members) in its place; a hierarchy
+    ''' hierarchy takes its checked members (and calculated members; a measure as the cube's Measure, which the
+    ''' measures' menus look for on the axis) in its place; a hierarchy
     ''' with none checked stays as it was. The axes changed are prepared again; True when one was.
     ''' </summary>
     Public Function UpdateParserBuilder(ByVal MyBuilder As Cydalio.OlapParser.ParserBuilder) As Boolean
@@ -85,7 +86,7 @@ Partial Public Class DialogIsolateMembersMore
                 Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = TryCast(MyNode.Tag, Cydalio.Connectors.Olap.Hierarchy)
                 Dim MyObjects As New Cydalio.OlapParser.ParserObjects
                 For Each MyChild As TreeNode In MyNode.Nodes
-                    If MyChild.Checked AndAlso MyChild.Tag IsNot Nothing Then MyObjects.Add(New Cydalio.OlapParser.ParserObject(MyChild.Tag))
+                    If MyChild.Checked AndAlso MyChild.Tag IsNot Nothing Then MyObjects.Add(New Cydalio.OlapParser.ParserObject(If(CObj(MyBuilder.Cube.Measures(MyChild.Tag.UniqueName)), MyChild.Tag)))
                 Next
                 If MyHierarchy Is Nothing OrElse MyObjects.Count = 0 Then Continue For
                 MyParsers(MyIndex).ReplaceHierarchy(MyHierarchy, MyObjects)
