@@ -144,11 +144,12 @@ Partial Public Class SheetSource
     End Sub
 
     ''' <summary>
-    ''' A graph added to the sheet: its layout is set again and the panel reported as executed.
+    ''' A graph added to the sheet: its layout is set again and the window told of its panel's results, as after a 2D
+    ''' graph; the sheet's current event stays as its run left it (Executed), which the window's pivot tables wait for.
     ''' </summary>
     Private Sub TraceSheetAction()
         SetReportLayout_Free()
-        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.SmartPanelExecuted, mvarCurrentPanel)
+        OnSmartPanelEventHandler(mvarCurrentPanel, CVSmartPanelEvents.CVOLAPResults, Nothing)
     End Sub
 
     ''' <summary>

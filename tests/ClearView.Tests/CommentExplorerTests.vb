@@ -112,4 +112,21 @@ Public Class CommentExplorerTests
         Assert.Equal("DataStyle", mvarWindow.PivotTable.GetCellStyle(MyRow, MyCol).Name)
     End Sub
 
+    ''' <summary>
+    ''' Issue 66: once Pivot Graph 3D has charted a measure, a real right-click on a cell and on Add Cell note... still open
+    ''' the note dialog and keep its note (the graph had left the sheet's current event, which the window's pivot tables wait
+    ''' for, at SmartPanelExecuted).
+    ''' </summary>
+    <Fact>
+    Public Sub ACellNoteIsAddedAfterAPivotGraph3D()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteCategoryPivot(False)
+        WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBPivotGraph3D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Sales Amount").PerformClick()
+        Assert.NotNull(mvarWindow.PivotGraph3D)
+        AnswerNote("Check returns")
+        DashboardTests.MouseClick(MyTable, MyTable.GetCellRect(MyTable.Rows.Fixed, MyTable.Cols.Fixed), 3)
+        Dim MyMenu As ContextMenuStrip = CType(DAXEditorTests.Member(MyTable, "PopupMenu"), ContextMenuStrip)
+        DashboardTests.MouseClick(MyMenu, MyMenu.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Add Cell note...").Bounds, 1)
+        Assert.Contains("Check returns", MyTable.PivotData.PivotCellNotes.Cast(Of PivotCellNote)().Single().Comments)
+    End Sub
+
 End Class
