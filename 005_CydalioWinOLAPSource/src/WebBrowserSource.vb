@@ -70,11 +70,12 @@ Public Class WebBrowserSource
         Dim myControl As WebBrowserSource
         Dim myHasData As Boolean
 
-        ' Returns Nothing when the source is Nothing or has not loaded an address yet.
+        ' Returns Nothing when the source is Nothing or has not navigated to an address yet (its NavigatedUrl, which a
+        ' browser without an engine sets too, where it leaves Url empty).
         If MySource Is Nothing Then
             myHasData = False
         Else
-            myHasData = MySource.Url IsNot Nothing
+            myHasData = Not String.IsNullOrEmpty(MySource.NavigatedUrl)
         End If
 
         If myHasData Then
@@ -82,7 +83,7 @@ Public Class WebBrowserSource
 
             ' Only the address is copied, as a fresh Uri in Tag. The new control does not
             ' navigate until ExecuteQuery reads that Tag.
-            myURL = New Uri(MySource.Url.AbsoluteUri)
+            myURL = New Uri(MySource.NavigatedUrl)
 
             myControl.Tag = myURL
 

@@ -194,6 +194,27 @@ Public Class DashboardTests
         SaveAndReopen(Sub() Assert.Equal({MyKept, MyKept}, Sheets().Select(Function(s) WebAndReport(s))))
     End Sub
 
+    ''' <summary>
+    ''' Issue 66: a web page panel's Copy Panel and another panel's Paste Panel, clicked in their header menus, give that
+    ''' panel a web page of the same address (Mono's browser has no engine and leaves Url empty, so nothing was copied).
+    ''' </summary>
+    <Fact>
+    Public Sub PastePanelPutsTheCopiedWebPageIntoThePanel()
+        mvarWindow.Show()
+        Click("RSBNewDashboard")
+        WithDialog(Of Cydalio.ClearView.DialogWebPageURL)(Sub() HeaderMenu(Panels()(1), "Web Page..."), Sub(d)
+                                                                                                            DialogItem(d, "txtName").Text = "file:///tmp/catalog.html"
+                                                                                                            StatusButton(d, "ButtonOK").PerformClick()
+                                                                                                        End Sub)
+        Dim MyHeaderMenu As Action(Of SmartPanel, String) = Sub(p, MyItem)
+                                                                MouseClick(p, p.CPHeaders(0).DrawBounds, 3)
+                                                                MouseClick(p.CPHeaders(0).PopupMenu, p.CPHeaders(0).PopupMenu.Items(MyItem).Bounds, 1)
+                                                            End Sub
+        MyHeaderMenu(Panels()(1), "MenuCopyPanel")
+        MyHeaderMenu(Panels()(2), "MenuPastePanel")
+        Assert.Equal("file:///tmp/catalog.html", Assert.IsType(Of Cydalio.Win.OLAP.Source.WebBrowserSource)(Panels()(2).Controls(0)).NavigatedUrl)
+    End Sub
+
     ''' <summary>The sheets of the current document, in order.</summary>
     Private Function Sheets() As List(Of Cydalio.Win.OLAP.Source.CVReportSheet)
         Return CType(mvarWindow.CurrentDocument, Cydalio.Win.OLAP.Source.CVMultiReport).CVReportSheets.Cast(Of Cydalio.Win.OLAP.Source.CVReportSheet)().ToList()
