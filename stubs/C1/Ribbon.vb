@@ -580,6 +580,13 @@ Namespace C1.Win.C1Ribbon
                                                    Strip.LayoutStyle = If(TypeOf StripItem.Owner Is ToolStripDropDown, ToolStripLayoutStyle.Flow, ToolStripLayoutStyle.HorizontalStackWithOverflow)
                                                    If Strip.LayoutStyle = ToolStripLayoutStyle.Flow Then DirectCast(Strip.LayoutSettings, FlowLayoutSettings).FlowDirection = FlowDirection.TopDown
                                                End Sub
+            ' a flow sizes each button to its content: one of neither caption nor image (its tool tip alone) stands as tall as
+            ' on a ribbon group, a blank face to point at and press, not a 4 px sliver
+            AddHandler Strip.Layout, Sub(s, e)
+                                         For Each b As ToolStripItem In Strip.Items
+                                             If Strip.LayoutStyle = ToolStripLayoutStyle.Flow AndAlso b.Text = "" AndAlso b.Image Is Nothing Then b.AutoSize = False : b.Size = New Size(23, 18)
+                                         Next
+                                     End Sub
         End Sub
         ''' <summary>The position of the pressed button among the group's buttons (-1 when none); setting it presses that button alone.</summary>
         Public Property SelectedItem As Integer

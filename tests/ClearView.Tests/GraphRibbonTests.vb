@@ -197,11 +197,11 @@ Public Class GraphRibbonTests
         Assert.All(MySeries, Sub(s) Assert.Equal(2, s.Length))
     End Sub
 
-    ''' <summary>Opens the Graph tab's Gridlines list, then its Primary Horizontal Axis list, with real clicks; gives both.</summary>
-    Private Function OpenHorizontalGridLines() As ToolStripDropDownItem()
+    ''' <summary>Opens a list of the Graph tab (Gridlines unless named), then its list of this name (Primary Horizontal Axis), with real clicks; gives both.</summary>
+    Private Function OpenHorizontalGridLines(Optional ByVal MyMenu As String = "RMGraphGridLines", Optional ByVal MyListName As String = "RMGrildLinesX") As ToolStripDropDownItem()
         Dim MyRibbon As C1Ribbon = FindAll(Of C1Ribbon)(mvarWindow).Single()
-        Dim MyGridLines As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), "RMGraphGridLines")
-        Dim MyLists As ToolStripDropDownItem() = {MyGridLines, RibbonItem(Of RibbonMenu)(MyGridLines.Items.Cast(Of RibbonItem)(), "RMGrildLinesX")}.Select(Function(m) CType(StripItem(m), ToolStripDropDownItem)).ToArray()
+        Dim MyGridLines As RibbonMenu = RibbonItem(Of RibbonMenu)(GroupItems(MyRibbon), MyMenu)
+        Dim MyLists As ToolStripDropDownItem() = {MyGridLines, RibbonItem(Of RibbonMenu)(MyGridLines.Items.Cast(Of RibbonItem)(), MyListName)}.Select(Function(m) CType(StripItem(m), ToolStripDropDownItem)).ToArray()
         mvarWindow.Show()
         MyRibbon.SelectedTab = MyRibbon.Tabs.Cast(Of RibbonTab)().Single(Function(t) t.Name = "RTGraph")
         ' the tab's scroll bar brings the Gridlines group into view
@@ -246,6 +246,16 @@ Public Class GraphRibbonTests
             Assert.True(MyToggles(i).Bounds.Top >= MyToggles(i - 1).Bounds.Bottom)
         Next
         Assert.True(Screen.PrimaryScreen.Bounds.Contains(MyLists(1).DropDown.Bounds))
+        MyLists(0).HideDropDown()
+    End Sub
+
+    ''' <summary>Issue 64: the caption-less toggles of Axes > Primary Horizontal Axis (a tool tip each) stand as tall as a line of text.</summary>
+    <Fact>
+    Public Sub TheAxisTogglesWithoutCaptionStandTallEnoughToPress()
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines("RMGraphAxes", "RMAxisX")
+        Dim MyToggles As List(Of ToolStripItem) = CType(MyLists(1).Tag, RibbonMenu).Items.OfType(Of RibbonToggleGroup)().SelectMany(Function(g) g.Items.Cast(Of RibbonItem)()).Select(AddressOf StripItem).ToList()
+        Assert.Equal(6, MyToggles.Count)
+        Assert.All(MyToggles, Sub(t) Assert.True(t.Height >= t.Font.Height, t.ToolTipText & " " & t.Bounds.ToString()))
         MyLists(0).HideDropDown()
     End Sub
 
