@@ -459,6 +459,14 @@ Namespace C1.Win.C1Ribbon
                                                  If TypeOf item.Owner IsNot ToolStripDropDown Then Application.AddMessageFilter(closer)
                                              End Sub
             AddHandler item.DropDown.Closed, Sub(s, e) Application.RemoveMessageFilter(closer)
+            ' Mono moves a list that would run past the screen's right edge back onto it, over the list it opened from, with the
+            ' width it had before it was shown (a list grows as its hosted strips take their size): once open, a list of a list
+            ' that has no room on that list's right opens on its left, and every list lies on the screen
+            AddHandler item.DropDown.Opened, Sub(s, e)
+                                                 Dim area = Screen.FromControl(item.DropDown).Bounds
+                                                 Dim x = If(TypeOf item.Owner Is ToolStripDropDown AndAlso item.Owner.Right + item.DropDown.Width > area.Right, item.Owner.Left - item.DropDown.Width, item.DropDown.Left)
+                                                 item.DropDown.Left = Math.Max(area.Left, Math.Min(x, area.Right - item.DropDown.Width))
+                                             End Sub
             ' a list open while its window is disposed raises no Closed
             AddHandler item.Disposed, Sub(s, e) Application.RemoveMessageFilter(closer)
         End Sub

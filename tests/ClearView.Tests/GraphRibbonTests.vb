@@ -259,4 +259,14 @@ Public Class GraphRibbonTests
         MyLists(0).HideDropDown()
     End Sub
 
+    ''' <summary>Issue 64: the Gridlines list at the screen's right edge opens Primary Horizontal Axis on its left, on the screen, not over it.</summary>
+    <Fact>
+    Public Sub AListWithNoRoomRightOfItsListOpensOnItsLeft()
+        mvarWindow.Bounds = Screen.PrimaryScreen.Bounds
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
+        Assert.False(MyLists(1).DropDown.Bounds.IntersectsWith(MyLists(0).DropDown.Bounds))
+        Assert.True(Screen.PrimaryScreen.Bounds.Contains(MyLists(1).DropDown.Bounds))
+        MyLists(0).HideDropDown()
+    End Sub
+
 End Class
