@@ -278,7 +278,8 @@ Namespace C1.Win.C1Ribbon
             End Get
             Set(value As String)
                 mToolTip = value
-                If StripItem IsNot Nothing Then StripItem.ToolTipText = value
+                ' shown as a super tool tip shows it: the text of its markup
+                If StripItem IsNot Nothing Then StripItem.ToolTipText = C1.Win.C1SuperTooltip.C1SuperTooltip.PlainText(value)
             End Set
         End Property
 

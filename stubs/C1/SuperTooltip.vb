@@ -1,5 +1,5 @@
 ' Stand-in for the ComponentOne C1SuperTooltip (C1.Win.C1SuperTooltip), built on the Windows Forms ToolTip.
-' The HTML text the program passes is shown as plain text (tags dropped, line breaks kept).
+' The HTML text the program passes is shown as plain text (tags dropped, line breaks kept, a table's cells apart).
 Imports System.Text.RegularExpressions
 
 Namespace C1.Win.C1SuperTooltip
@@ -28,6 +28,7 @@ Namespace C1.Win.C1SuperTooltip
         Friend Shared Function PlainText(html As String) As String
             If String.IsNullOrEmpty(html) Then Return ""
             Dim t = Regex.Replace(html, "<\s*(br|/p|/tr|/div|/h\d)\s*/?>", vbCrLf, RegexOptions.IgnoreCase)
+            t = Regex.Replace(t, "</td>\s*<td[^>]*>", " ", RegexOptions.IgnoreCase)
             t = Regex.Replace(t, "<[^>]*>", "")
             Return System.Net.WebUtility.HtmlDecode(t).Trim()
         End Function

@@ -296,6 +296,17 @@ Public Class PivotExploreTests
         End Try
     End Sub
 
+    ''' <summary>Issue 64: a row hierarchy's button shows its tool tip's text, not its markup.</summary>
+    <Fact>
+    Public Sub ARowHierarchysToolTipShowsItsText()
+        Try
+            DesignSamplePivot()
+            Assert.Equal("Product" & vbCrLf & "Axis Rows", GraphRibbonTests.StripItem(RowButtons().Single()).ToolTipText)
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub FindSelectsTheMemberItFinds()
         Try
