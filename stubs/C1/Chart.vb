@@ -972,18 +972,64 @@ Namespace C1.Win.C1Chart
         Public Property Value As Double
     End Class
 
-    ''' <summary>An axis: range (automatic unless set), ticks, grid lines, annotation and value labels.</summary>
+    ''' <summary>An axis: range (automatic unless set), ticks, grid lines, annotation and value labels; a change of what is drawn of it draws the chart again.</summary>
     Public Class Axis
+        Inherits ChartSetting
         Public Property Text As String = ""
-        Public Property Visible As Boolean = True
+        Private mVisible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return mVisible
+            End Get
+            Set(value As Boolean)
+                mVisible = value
+                Changed()
+            End Set
+        End Property
+        Private mCompass As CompassEnum
         Public Property Compass As CompassEnum
+            Get
+                Return mCompass
+            End Get
+            Set(value As CompassEnum)
+                mCompass = value
+                Changed()
+            End Set
+        End Property
+        Private mReversed As Boolean
         Public Property Reversed As Boolean
+            Get
+                Return mReversed
+            End Get
+            Set(value As Boolean)
+                mReversed = value
+                Changed()
+            End Set
+        End Property
         Public Property Opposite As Boolean
         Public Property OnTop As Boolean
         Public Property Thickness As Integer = 1
         Public Property IsLogarithmic As Boolean
+        Private mAnnoFormat As FormatEnum
         Public Property AnnoFormat As FormatEnum
-        Public Property AnnoFormatString As String = ""
+            Get
+                Return mAnnoFormat
+            End Get
+            Set(value As FormatEnum)
+                mAnnoFormat = value
+                Changed()
+            End Set
+        End Property
+        Private mAnnoFormatString As String = ""
+        Public Property AnnoFormatString As String
+            Get
+                Return mAnnoFormatString
+            End Get
+            Set(value As String)
+                mAnnoFormatString = value
+                Changed()
+            End Set
+        End Property
         Public Property AnnoMethod As AnnotationMethodEnum
         Public Property AnnotationMethod As AnnotationMethodEnum
             Get
@@ -995,7 +1041,16 @@ Namespace C1.Win.C1Chart
         End Property
         Public Property AnnotationRotation As Integer
         Public Property NoAnnoOverlap As Boolean
-        Public Property TickLabels As TickLabelsEnum = TickLabelsEnum.NextToAxis
+        Private mTickLabels As TickLabelsEnum = TickLabelsEnum.NextToAxis
+        Public Property TickLabels As TickLabelsEnum
+            Get
+                Return mTickLabels
+            End Get
+            Set(value As TickLabelsEnum)
+                mTickLabels = value
+                Changed()
+            End Set
+        End Property
         Public Property TickMajor As TickMarksEnum = TickMarksEnum.Outside
         Public Property TickMinor As TickMarksEnum
         Public Property TextVertical As Boolean
@@ -1235,8 +1290,10 @@ Namespace C1.Win.C1Chart
             For Each MyStyle As Style In {Header.Style, Footer.Style, Legend.Style, ChartArea.Style, Style}
                 MyStyle.mChart = Me
             Next
-            For Each MyGrid As AxisGrid In {ChartArea.AxisX.GridMajor, ChartArea.AxisX.GridMinor, ChartArea.AxisY.GridMajor, ChartArea.AxisY.GridMinor, ChartArea.AxisY2.GridMajor, ChartArea.AxisY2.GridMinor}
-                MyGrid.mChart = Me
+            For Each MyAxis As Axis In {ChartArea.AxisX, ChartArea.AxisY, ChartArea.AxisY2}
+                MyAxis.mChart = Me
+                MyAxis.GridMajor.mChart = Me
+                MyAxis.GridMinor.mChart = Me
             Next
             DoubleBuffered = True
             SetStyle(ControlStyles.ResizeRedraw, True)
@@ -1344,7 +1401,7 @@ Namespace C1.Win.C1Chart
                 Next
                 area = Rectangle.FromLTRB(area.Left, area.Top, mLegendRect.Left - 6, area.Bottom)
             End If
-            mPlotRect = Rectangle.FromLTRB(area.Left + If(ChartArea.AxisY.Visible, 50, 4), area.Top + 4, area.Right - If(ChartArea.AxisY2.Visible, 50, 8), area.Bottom - If(ChartArea.AxisX.Visible, 24, 4))
+            mPlotRect = Rectangle.FromLTRB(area.Left + AxisRoom(CompassEnum.West, 50, 4), area.Top + AxisRoom(CompassEnum.North, 20, 4), area.Right - AxisRoom(CompassEnum.East, 50, 8), area.Bottom - AxisRoom(CompassEnum.South, 24, 4))
             If mPlotRect.Width <= 4 OrElse mPlotRect.Height <= 4 Then Return
             If ChartArea.PlotArea.BackColor.A > 0 Then
                 Using b As New SolidBrush(ChartArea.PlotArea.BackColor)
@@ -1361,6 +1418,18 @@ Namespace C1.Win.C1Chart
             Next
             g.DrawRectangle(Pens.Gray, mPlotRect)
         End Sub
+
+        ''' <summary>The room on a side of the plot: room when a visible axis has its labels there, else others.</summary>
+        Private Function AxisRoom(MySide As CompassEnum, room As Integer, others As Integer) As Integer
+            Return If({ChartArea.AxisX, ChartArea.AxisY, ChartArea.AxisY2}.Any(Function(a) a.Visible AndAlso Side(a) = MySide AndAlso a.TickLabels <> TickLabelsEnum.None), room, others)
+        End Function
+
+        ''' <summary>The side an axis' labels stand on: its own (X south, Y west, Y2 east), or the other side of the plot when its compass names that.</summary>
+        Private Function Side(a As Axis) As CompassEnum
+            Dim MyOwn = If(a Is ChartArea.AxisX, CompassEnum.South, If(a Is ChartArea.AxisY, CompassEnum.West, CompassEnum.East))
+            Dim MyOther = If(a Is ChartArea.AxisX, CompassEnum.North, If(a Is ChartArea.AxisY, CompassEnum.East, CompassEnum.West))
+            Return If(a.Compass = MyOther, MyOther, MyOwn)
+        End Function
 
         Private Sub DrawPie(g As Graphics, gr As ChartGroup)
             Dim values = gr.ChartData.SeriesList.Where(Function(s) s.Display <> SeriesDisplayEnum.Exclude).Select(Function(s) Math.Abs(If(Double.IsNaN(s.Y.NumberAt(0)), 0, s.Y.NumberAt(0)))).ToList()
@@ -1391,24 +1460,24 @@ Namespace C1.Win.C1Chart
             If stacked Then dataMax = Enumerable.Range(0, n).Max(Function(i) list.Sum(Function(s) If(Double.IsNaN(s.Y.NumberAt(i)), 0, Math.Max(0, s.Y.NumberAt(i)))))
             Dim yr = yAxis.Range(dataMin, dataMax)
             Dim xr = ChartArea.AxisX.Range(0, n - 1 + If(isBar, 1, 0))
-            Dim px = Function(v As Double) CSng(mPlotRect.Left + (v - xr.Item1) / (xr.Item2 - xr.Item1) * mPlotRect.Width)
-            Dim py = Function(v As Double) CSng(mPlotRect.Bottom - (v - yr.Item1) / (yr.Item2 - yr.Item1) * mPlotRect.Height)
-            ' y annotation: five steps
+            Dim px = Function(v As Double) CSng(mPlotRect.Left + If(ChartArea.AxisX.Reversed, xr.Item2 - v, v - xr.Item1) / (xr.Item2 - xr.Item1) * mPlotRect.Width)
+            Dim py = Function(v As Double) CSng(mPlotRect.Bottom - If(yAxis.Reversed, yr.Item2 - v, v - yr.Item1) / (yr.Item2 - yr.Item1) * mPlotRect.Height)
+            ' y annotation: five steps, on the axis' side
             If yAxis.Visible Then
                 For k = 0 To 4
                     Dim v = yr.Item1 + k * (yr.Item2 - yr.Item1) / 4
                     Dim y = py(v)
                     If yAxis.GridMajor.Visible Then g.DrawLine(Pens.Gainsboro, mPlotRect.Left, y, mPlotRect.Right, y)
-                    Dim x = If(yAxis Is ChartArea.AxisY2, mPlotRect.Right + 2, mPlotRect.Left - 48)
-                    TextRenderer.DrawText(g, yAxis.Format(v), Font, New Rectangle(x, CInt(y) - 7, 46, 14), Color.Black, If(yAxis Is ChartArea.AxisY2, TextFormatFlags.Left, TextFormatFlags.Right))
+                    Dim x = If(Side(yAxis) = CompassEnum.East, mPlotRect.Right + 2, mPlotRect.Left - 48)
+                    If yAxis.TickLabels <> TickLabelsEnum.None Then TextRenderer.DrawText(g, yAxis.Format(v), Font, New Rectangle(x, CInt(y) - 7, 46, 14), Color.Black, If(Side(yAxis) = CompassEnum.East, TextFormatFlags.Left, TextFormatFlags.Right))
                 Next
             End If
-            ' x annotation: value labels or point numbers
-            If ChartArea.AxisX.Visible Then
+            ' x annotation: value labels or point numbers, below the plot or above it
+            If ChartArea.AxisX.Visible AndAlso ChartArea.AxisX.TickLabels <> TickLabelsEnum.None Then
                 Dim step_ = Math.Max(1, n \ 10)
                 For i = 0 To n - 1 Step step_
                     Dim t = If(i < ChartArea.AxisX.ValueLabels.Count, ChartArea.AxisX.ValueLabels(i).Text, If(list(0).X.Length > i, Convert.ToString(list(0).X(i)), (i + 1).ToString()))
-                    TextRenderer.DrawText(g, t, Font, New Rectangle(CInt(px(i + If(isBar, 0.5, 0))) - 40, mPlotRect.Bottom + 2, 80, 16), Color.Black, TextFormatFlags.HorizontalCenter Or TextFormatFlags.EndEllipsis)
+                    TextRenderer.DrawText(g, t, Font, New Rectangle(CInt(px(i + If(isBar, 0.5, 0))) - 40, If(Side(ChartArea.AxisX) = CompassEnum.North, mPlotRect.Top - 18, mPlotRect.Bottom + 2), 80, 16), Color.Black, TextFormatFlags.HorizontalCenter Or TextFormatFlags.EndEllipsis)
                 Next
             End If
             Dim baseline(n - 1) As Double
@@ -1421,9 +1490,9 @@ Namespace C1.Win.C1Chart
                     Dim v = s.Y.NumberAt(i)
                     If Double.IsNaN(v) Then Continue For
                     If isBar Then
-                        Dim slot = (px(1) - px(0)) * gr.Bar.ClusterWidth / 100.0F
+                        Dim slot = Math.Abs(px(1) - px(0)) * gr.Bar.ClusterWidth / 100.0F
                         Dim w = If(stacked, slot, slot / list.Count)
-                        Dim left = px(i + 0.5) - slot / 2 + If(stacked, 0, si * w)
+                        Dim left = px(i + 0.5) - slot / 2 + If(stacked, 0, If(ChartArea.AxisX.Reversed, list.Count - 1 - si, si) * w)
                         Dim top = py(baseline(i) + v), bottom = py(baseline(i))
                         Using b As New SolidBrush(c)
                             g.FillRectangle(b, left, Math.Min(top, bottom), Math.Max(1, w - 1), Math.Abs(bottom - top))
@@ -1440,7 +1509,7 @@ Namespace C1.Win.C1Chart
                 If pts.Count > 1 AndAlso s.LineStyle.Pattern <> LinePatternEnum.None Then
                     Using pen As New Pen(c, Math.Max(1, s.LineStyle.Thickness))
                         If gr.ChartType = Chart2DTypeEnum.Area Then
-                            Dim poly = New List(Of PointF)(pts) From {New PointF(pts.Last().X, mPlotRect.Bottom), New PointF(pts(0).X, mPlotRect.Bottom)}
+                            Dim poly = New List(Of PointF)(pts) From {New PointF(pts.Last().X, py(yr.Item1)), New PointF(pts(0).X, py(yr.Item1))}
                             Using b As New SolidBrush(Color.FromArgb(128, c))
                                 g.FillPolygon(b, poly.ToArray())
                             End Using

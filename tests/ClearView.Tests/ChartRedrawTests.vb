@@ -4,7 +4,7 @@ Imports Cydalio.Olap.Data
 Imports Cydalio.Solutions
 Imports Xunit
 
-''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type (a stacked bar's axis reaching its whole stack) or shows its legend or gridlines.</summary>
+''' <summary>A graph on screen is drawn again when the Graph tab changes its chart type (a stacked bar's axis reaching its whole stack), shows its legend or gridlines or changes an axis.</summary>
 Public Class ChartRedrawTests
     Inherits SampleWindowTests
 
@@ -38,6 +38,24 @@ Public Class ChartRedrawTests
         WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBGridLinesAxisYMajor").PerformClick()
 
         Assert.True(MyGraph.ChartArea.AxisY.GridMajor.Visible)
+        Assert.True(MyRedraws > 0)
+    End Sub
+
+    ''' <summary>Issue 64 item 3: the Axes list's None hides the graph's horizontal axis and draws the graph again at once.</summary>
+    <Fact>
+    Public Sub TheAxesNoneToggleDrawsTheGraphAgain()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        WindowRibbon.Item(Of RibbonSplitButton)(mvarWindow, "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        Wait()
+        Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = mvarWindow.PivotGraph
+        Dim MyRedraws As Integer = 0
+        AddHandler MyGraph.Invalidated, Sub() MyRedraws += 1
+
+        WindowRibbon.Item(Of RibbonToggleButton)(mvarWindow, "RTBAxisXNone").PerformClick()
+
+        Assert.False(MyGraph.ChartArea.AxisX.Visible)
         Assert.True(MyRedraws > 0)
     End Sub
 
