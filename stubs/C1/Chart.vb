@@ -1109,7 +1109,7 @@ Namespace C1.Win.C1Chart
         End Function
         Friend Function Format(v As Double) As String
             If AnnoFormat = FormatEnum.NumericPercentage Then Return v.ToString("P0")
-            Return If(AnnoFormatString <> "", v.ToString(AnnoFormatString), v.ToString("G4"))
+            Return v.ToString(If(AnnoFormatString <> "", AnnoFormatString, "#,##0.##"))
         End Function
     End Class
 
@@ -1281,6 +1281,8 @@ Namespace C1.Win.C1Chart
         Private mPlotRect As Rectangle
         Private mLegendRect As Rectangle
         Private mHeaderRect As Rectangle
+        ''' <summary>The room kept for the value labels (the widest drawn the last time, at least 46), and the widest drawn this time.</summary>
+        Private mLabelWidth As Integer = 46, mWidestLabel As Integer
 
         Public Sub New()
             ChartGroups = New ChartGroups(Me)
@@ -1365,6 +1367,7 @@ Namespace C1.Win.C1Chart
         ''' <summary>Plain drawing: header and footer, legend, axes with their range and the series of each visible group.</summary>
         Private Sub Render(g As Graphics, bounds As Rectangle)
             PlottedPoints.Clear()
+            mWidestLabel = 46
             LegendEntries.Clear()
             Dim area = Rectangle.Inflate(bounds, -6, -6)
             mHeaderRect = Rectangle.Empty
@@ -1401,7 +1404,7 @@ Namespace C1.Win.C1Chart
                 Next
                 area = Rectangle.FromLTRB(area.Left, area.Top, mLegendRect.Left - 6, area.Bottom)
             End If
-            mPlotRect = Rectangle.FromLTRB(area.Left + AxisRoom(CompassEnum.West, 50, 4), area.Top + AxisRoom(CompassEnum.North, 20, 4), area.Right - AxisRoom(CompassEnum.East, 50, 8), area.Bottom - AxisRoom(CompassEnum.South, 24, 4))
+            mPlotRect = Rectangle.FromLTRB(area.Left + AxisRoom(CompassEnum.West, mLabelWidth + 4, 4), area.Top + AxisRoom(CompassEnum.North, 20, 4), area.Right - AxisRoom(CompassEnum.East, mLabelWidth + 4, 8), area.Bottom - AxisRoom(CompassEnum.South, 24, 4))
             If mPlotRect.Width <= 4 OrElse mPlotRect.Height <= 4 Then Return
             If ChartArea.PlotArea.BackColor.A > 0 Then
                 Using b As New SolidBrush(ChartArea.PlotArea.BackColor)
@@ -1417,6 +1420,8 @@ Namespace C1.Win.C1Chart
                 DrawGroup(g, gr, If(gr Is ChartGroups.Group1, ChartArea.AxisY2, ChartArea.AxisY))
             Next
             g.DrawRectangle(Pens.Gray, mPlotRect)
+            ' labels wider or narrower than the room kept: drawn again in the room they take
+            If mWidestLabel <> mLabelWidth Then mLabelWidth = mWidestLabel : Invalidate()
         End Sub
 
         ''' <summary>The room on a side of the plot: room when a visible axis has its labels there, else others.</summary>
@@ -1468,8 +1473,10 @@ Namespace C1.Win.C1Chart
                     Dim v = yr.Item1 + k * (yr.Item2 - yr.Item1) / 4
                     Dim y = py(v)
                     If yAxis.GridMajor.Visible Then g.DrawLine(Pens.Gainsboro, mPlotRect.Left, y, mPlotRect.Right, y)
-                    Dim x = If(Side(yAxis) = CompassEnum.East, mPlotRect.Right + 2, mPlotRect.Left - 48)
-                    If yAxis.TickLabels <> TickLabelsEnum.None Then TextRenderer.DrawText(g, yAxis.Format(v), Font, New Rectangle(x, CInt(y) - 7, 46, 14), Color.Black, If(Side(yAxis) = CompassEnum.East, TextFormatFlags.Left, TextFormatFlags.Right))
+                    Dim t = yAxis.Format(v), w = TextRenderer.MeasureText(t, Font).Width
+                    If yAxis.TickLabels <> TickLabelsEnum.None Then mWidestLabel = Math.Max(mWidestLabel, w)
+                    Dim x = If(Side(yAxis) = CompassEnum.East, mPlotRect.Right + 2, mPlotRect.Left - 2 - w)
+                    If yAxis.TickLabels <> TickLabelsEnum.None Then TextRenderer.DrawText(g, t, Font, New Rectangle(x, CInt(y) - 7, w, 14), Color.Black)
                 Next
             End If
             ' x annotation: value labels or point numbers, below the plot or above it
