@@ -238,6 +238,31 @@ Namespace C1.Win.C1Command
             MyBase.OnEnter(e)
         End Sub
 
+        ''' <summary>
+        ''' The pages as controls. Mono's tab control keeps its index when the selected page is removed and a page follows it,
+        ''' so the page that came into that place stayed hidden and no SelectedIndexChanged was raised (closing the first of two
+        ''' documents left the other blank and the window on the closed one); that page now shows and the change is raised, as
+        ''' when its tab is clicked.
+        ''' </summary>
+        Protected Overrides Function CreateControlsInstance() As Control.ControlCollection
+            Return New PageControls(Me)
+        End Function
+
+        Private Class PageControls
+            Inherits TabControl.ControlCollection
+            Public Sub New(owner As C1DockingTab)
+                MyBase.New(owner)
+            End Sub
+            Public Overrides Sub Remove(value As Control)
+                Dim MyTab = DirectCast(Owner, C1DockingTab)
+                Dim MyFollowed As Boolean = value Is CType(MyTab, TabControl).SelectedTab AndAlso MyTab.SelectedIndex < MyTab.TabCount - 1
+                MyBase.Remove(value)
+                If Not MyFollowed Then Return
+                CType(MyTab, TabControl).SelectedTab.Show()
+                MyTab.OnSelectedIndexChanged(EventArgs.Empty)
+            End Sub
+        End Class
+
         Public Shadows Property SelectedTab As C1DockingTabPage
             Get
                 Return TryCast(MyBase.SelectedTab, C1DockingTabPage)

@@ -40,4 +40,32 @@ Public Class ReportTests
         End While
         Assert.NotEmpty(MyTables)
     End Sub
+
+    ''' <summary>
+    ''' Issue 64 item 6: of two reports, the first current, File > Close > Close Active Document shows the other and the
+    ''' status bar follows it, as a click on its tab does.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingTheFirstOfTwoReportsShowsTheOther()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyClose As C1.Win.C1Ribbon.RibbonMenu = FindAll(Of C1.Win.C1Ribbon.C1Ribbon)(mvarWindow).Single().ApplicationMenu.LeftPaneItems.OfType(Of C1.Win.C1Ribbon.RibbonMenu)().Single(Function(m) m.Name = "RMClose")
+        Dim MyCommand As Func(Of String, C1.Win.C1Ribbon.RibbonItem) = Function(n) MyClose.Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Name = n)
+        ' the start page goes too, so that the two reports stand first
+        MyCommand("RBCloseAllDocuments").PerformClick()
+        For Each MyMeasures As String In {"[Measures].[Sales Amount]", "[Measures].[Sales Amount], [Measures].[Quantity]"}
+            ExecuteReport(MySource, New Cydalio.Olap.Data.PivotData(MySource.Cube, "SELECT {" & MyMeasures & "} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+            Wait()
+        Next
+        Dim MyTabs As C1.Win.C1Command.C1DockingTab = FindAll(Of C1.Win.C1Command.C1DockingTab)(mvarWindow).Single(Function(t) t.Name = "DockingTabFill")
+        Dim MyOther As TabPage = MyTabs.TabPages(1)
+        DashboardTests.MouseClick(MyTabs, MyTabs.GetTabRect(0), 1)
+        Assert.Equal(0, MyTabs.SelectedIndex)
+
+        MyCommand("RBCloseActiveDocument").PerformClick()
+        Application.DoEvents()
+
+        Assert.Same(MyOther, MyTabs.SelectedTab)
+        Assert.True(MyOther.Visible)
+        Assert.Equal("Rows: 3 ,Columns: 2 ,Cells: 6", FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(mvarWindow).Single().LeftPaneItems.OfType(Of C1.Win.C1Ribbon.RibbonLabel)().Single(Function(l) l.Name = "SBPanelInfo").Text)
+    End Sub
 End Class
