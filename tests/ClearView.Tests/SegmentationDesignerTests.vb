@@ -108,4 +108,17 @@ Public Class SegmentationDesignerTests
         Assert.Equal({"Bikes=39300", "Clothing=1000", "Accessories=912"}, MySegments)
     End Sub
 
+    ''' <summary>Issue 70: two members of one hierarchy in the filter list slice the segmentation by the member the WITH makes of both.</summary>
+    <Fact>
+    Public Sub TwoFilterMembersOfAHierarchySliceTheSegmentation()
+        Dim MySegments As String() = Design(Sub(MyDialog)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "Category", Function(s) s.MenuAddToRows)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "France", Function(s) s.MenuAddToFilter)
+                                                AddFromBrowser(MyDialog.DimensionsSource, "Germany", Function(s) s.MenuAddToFilter)
+                                                AddFromBrowser(MyDialog.MeasureSource, "Sales Amount", Function(s) s.MenuAddToMeasureArea)
+                                            End Sub)
+
+        Assert.Equal({"Bikes=92100", "Accessories=1821", "Clothing=1250"}, MySegments)
+    End Sub
+
 End Class

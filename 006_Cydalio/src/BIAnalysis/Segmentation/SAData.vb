@@ -319,7 +319,7 @@ Public Class SAData
                 myPivotParser = Cydalio.OlapParser.Parser.CreateInstance(Cydalio.Olap.Data.PivotAxisIndex.Segmentation, Me.FilterData, True)
                 myPivotParser.PrepareWhereMdx(True)
                 myWhereMdx = myPivotParser.SelectMdx
-                myWithMdx = myPivotParser.WithMdx
+                myWithMdx = myPivotParser.GetFilterWithCommand
 
                 If Not String.IsNullOrEmpty(myWhereMdx) Then
                     mvarWhereClause = myWhereMdx
