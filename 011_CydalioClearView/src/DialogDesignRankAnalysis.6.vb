@@ -46,9 +46,12 @@ Partial Public Class DialogDesignRankAnalysis
         MeasureData.AllowDrop = False
         FilterData.AllowDrop = False
 
-        ' The resets below run after this call, so all five area items start disabled,
-        ' untagged and with empty submenus, whatever state it left them in.
+        ' The resets below run after this call, so all five area items start shown, disabled,
+        ' untagged and with empty submenus, whatever state it left them in (it hides the rows
+        ' and filter items).
         MySender.PrepareContextMenu(GetParserBuilder(), MyData)
+        MySender.MenuAddToRows.Visible = True
+        MySender.MenuAddToFilter.Visible = True
 
         ' The same five menu items are reused for every selection, so flags, tags and submenus
         ' from the previous item are cleared first.

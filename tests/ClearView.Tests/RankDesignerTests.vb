@@ -111,4 +111,31 @@ Public Class RankDesignerTests
         Assert.False(MyEndDrop)
     End Sub
 
+    ''' <summary>
+    ''' Issue 70: a real right-click on Category shows Add to Row Area, on France Add to Filter Area (both were hidden, so
+    ''' only a drag filled those lists); real clicks on each and on its entry fill the rows and the filter.
+    ''' </summary>
+    <Fact>
+    Public Sub TheMenuOfARightClickedNodePutsItOnTheRowsAndInTheFilter()
+        Dim MyShown As New List(Of Boolean)
+        Dim MyLists As String() = Nothing
+        Design(SampleSource(), Sub(MyDialog)
+                                   For Each MyPick As String() In {New String() {"Category", "MenuAddToRows"}, New String() {"France", "MenuAddToFilter"}}
+                                       Dim MySource As DimOlapReport = MyDialog.DimensionsSource
+                                       Dim MyNode As TreeNode = FindNode(MySource.Nodes, MyPick(0))
+                                       MyNode.EnsureVisible()
+                                       DashboardTests.MouseClick(MySource, MyNode.Bounds, 3)
+                                       Dim MyMenu As ToolStripMenuItem = If(MyPick(1) = "MenuAddToRows", MySource.MenuAddToRows, MySource.MenuAddToFilter)
+                                       MyShown.Add(MyMenu.Visible AndAlso MyMenu.Enabled)
+                                       If Not MyShown.Last() Then Exit Sub
+                                       DashboardTests.MouseClick(MySource.PopupMenu, MyMenu.Bounds, 1)
+                                       DashboardTests.MouseClick(MyMenu.DropDown, MyMenu.DropDownItems(0).Bounds, 1)
+                                   Next
+                                   MyLists = {MyDialog.RowData.Items(0).Text, MyDialog.FilterData.Items(0).Text}
+                               End Sub)
+
+        Assert.Equal({True, True}, MyShown.ToArray())
+        Assert.Equal({"Category", "France"}, MyLists)
+    End Sub
+
 End Class
