@@ -1067,7 +1067,7 @@ Namespace C1.Win.C1Chart
         Public Property UnitMajor As Double
         Public Property FormatY As String
         Public ReadOnly Property GridMajor As New AxisGrid()
-        Public ReadOnly Property GridMinor As New AxisGrid()
+        Public ReadOnly Property GridMinor As New AxisGrid() With {.Pattern = LinePatternEnum.Dot}
         Public ReadOnly Property ScrollBar As New AxisScrollBar()
         Public ReadOnly Property ValueLabels As New ValueLabelsCollection()
         Public ReadOnly Property AlarmZones As New AlarmZonesCollection()
@@ -1452,6 +1452,14 @@ Namespace C1.Win.C1Chart
             Next
         End Sub
 
+        ''' <summary>A line of a grid that is shown, in its colour and pattern (the minor grid's dotted; LinePatternEnum names DashStyle's patterns in its order, one on).</summary>
+        Private Shared Sub DrawGrid(g As Graphics, grid As AxisGrid, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
+            If Not grid.Visible Then Return
+            Using pen As New Pen(grid.Color) With {.DashStyle = CType(Math.Max(0, grid.Pattern - 1), Drawing2D.DashStyle)}
+                g.DrawLine(pen, x1, y1, x2, y2)
+            End Using
+        End Sub
+
         Private Sub DrawGroup(g As Graphics, gr As ChartGroup, yAxis As Axis)
             Dim list = gr.ChartData.SeriesList.Where(Function(s) s.Display <> SeriesDisplayEnum.Exclude).ToList()
             If list.Count = 0 Then Return
@@ -1472,11 +1480,19 @@ Namespace C1.Win.C1Chart
                 For k = 0 To 4
                     Dim v = yr.Item1 + k * (yr.Item2 - yr.Item1) / 4
                     Dim y = py(v)
-                    If yAxis.GridMajor.Visible Then g.DrawLine(Pens.Gainsboro, mPlotRect.Left, y, mPlotRect.Right, y)
+                    DrawGrid(g, yAxis.GridMajor, mPlotRect.Left, y, mPlotRect.Right, y)
+                    If k < 4 Then DrawGrid(g, yAxis.GridMinor, mPlotRect.Left, py(v + (yr.Item2 - yr.Item1) / 8), mPlotRect.Right, py(v + (yr.Item2 - yr.Item1) / 8))
                     Dim t = yAxis.Format(v), w = TextRenderer.MeasureText(t, Font).Width
                     If yAxis.TickLabels <> TickLabelsEnum.None Then mWidestLabel = Math.Max(mWidestLabel, w)
                     Dim x = If(Side(yAxis) = CompassEnum.East, mPlotRect.Right + 2, mPlotRect.Left - 2 - w)
                     If yAxis.TickLabels <> TickLabelsEnum.None Then TextRenderer.DrawText(g, t, Font, New Rectangle(x, CInt(y) - 7, w, 14), Color.Black)
+                Next
+            End If
+            ' x grid: major lines at the categories, minor lines halfway between them
+            If ChartArea.AxisX.Visible Then
+                For i = 0 To n - 1
+                    DrawGrid(g, ChartArea.AxisX.GridMajor, px(i + If(isBar, 0.5, 0)), mPlotRect.Top, px(i + If(isBar, 0.5, 0)), mPlotRect.Bottom)
+                    If i < n - 1 Then DrawGrid(g, ChartArea.AxisX.GridMinor, px(i + If(isBar, 1, 0.5)), mPlotRect.Top, px(i + If(isBar, 1, 0.5)), mPlotRect.Bottom)
                 Next
             End If
             ' x annotation: value labels or point numbers, below the plot or above it

@@ -228,6 +228,22 @@ Public Class GraphRibbonTests
         Assert.False(MyLists(1).DropDown.Visible)
     End Sub
 
+    ''' <summary>Issue 69: a real click on Primary Horizontal Axis > Major GridLines draws the chart's grid at its categories.</summary>
+    <Fact>
+    Public Sub TheHorizontalAxisMajorGridlinesAreDrawnOnTheChart()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, "SELECT {[Measures].[Sales Amount]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        RibbonItem(Of RibbonSplitButton)(GroupItems(FindAll(Of C1Ribbon)(mvarWindow).Single()), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Sales Amount").PerformClick()
+        Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines()
+        Dim MyBefore As Drawing.Bitmap = CType(mvarWindow.PivotGraph.GetImage(), Drawing.Bitmap)
+        Dim MyMajor As RibbonToggleButton = RibbonItem(Of RibbonToggleButton)(RibbonItem(Of RibbonToggleGroup)(CType(MyLists(1).Tag, RibbonMenu).Items.Cast(Of RibbonItem)(), "RTGRMGrildLinesX").Items.Cast(Of RibbonItem)(), "RTBGridLinesAxisXMajor")
+        DashboardTests.MouseClick(StripItem(MyMajor).Owner, StripItem(MyMajor).Bounds, 1)
+        Dim MyAfter As Drawing.Bitmap = CType(mvarWindow.PivotGraph.GetImage(), Drawing.Bitmap)
+        Assert.True(mvarWindow.PivotGraph.ChartArea.AxisX.GridMajor.Visible)
+        Assert.Contains(True, Enumerable.Range(0, MyAfter.Width).SelectMany(Function(x) Enumerable.Range(0, MyAfter.Height).Select(Function(y) MyAfter.GetPixel(x, y) <> MyBefore.GetPixel(x, y))))
+    End Sub
+
     ''' <summary>Issue 59: a real click outside a list opened from another list closes both lists.</summary>
     <Fact>
     Public Sub AClickOutsideTheGridlinesListsClosesBoth()
