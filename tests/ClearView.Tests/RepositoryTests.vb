@@ -53,8 +53,13 @@ Public Class RepositoryTests
         OnDialog("FormConnectToRepository", Sub(f)
                                                  Member(f, "textBoxServer").Text = "localhost"
                                                  Member(f, "RBStandardLogon").Checked = True
-                                                 Member(f, "textBoxUserName").Text = "admin"
-                                                 Member(f, "textBoxPassword").Text = MyPassword
+                                                 ' The login is typed into its boxes with the keyboard (xdotool), as a user does.
+                                                 For Each MyLogin As String() In {({"textBoxUserName", "admin"}), ({"textBoxPassword", MyPassword})}
+                                                     Dim MyBox As Control = CType(Member(Member(f, MyLogin(0)), "Control"), Control)
+                                                     DashboardTests.MouseClick(MyBox.Parent, MyBox.Bounds, 1)
+                                                     Process.Start("xdotool", "type " & MyLogin(1)).WaitForExit()
+                                                 Next
+                                                 Wait()
                                                  Member(f, "ButtonSelectDatabase").PerformClick()
                                                  Member(f, "CboDatabases").Text = "PowerPanelsRepository"
                                                  Member(f, "txtDSName").Text = "Repository " & mvarName

@@ -154,7 +154,6 @@ Partial Class FormConnectToRepository
         '
         Me.textBoxUserName.Name = "textBoxUserName"
         Me.textBoxUserName.Padding = New System.Windows.Forms.Padding(0, 2, 0, 0)
-        Me.textBoxUserName.ReadOnly = True
         Me.textBoxUserName.Width = 300
         '
         'LabelPassword
@@ -167,7 +166,6 @@ Partial Class FormConnectToRepository
         '
         Me.textBoxPassword.Name = "textBoxPassword"
         Me.textBoxPassword.PasswordChar = "*"c
-        Me.textBoxPassword.ReadOnly = True
         Me.textBoxPassword.Width = 300
         '
         'InputGroupHeader4
