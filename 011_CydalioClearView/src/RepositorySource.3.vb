@@ -172,6 +172,7 @@ Partial Public Class RepositorySource
         Dim IsLeftClick As Boolean
         Dim IsNothingObjectSelected As Boolean
 
+        SolutionSource.mvarLabelEditTimer.Stop()
         IsLeftClick = (e.Button = MouseButtons.Left)
         If Not IsLeftClick Then
             Exit Sub

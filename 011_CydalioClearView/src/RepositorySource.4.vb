@@ -141,6 +141,7 @@ Partial Public Class RepositorySource
             Case Else
                 e.CancelEdit = True
         End Select
+        SolutionSource.DelayLabelEdit(e)
 
     End Sub
 

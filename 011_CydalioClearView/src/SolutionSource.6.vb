@@ -36,8 +36,15 @@ Partial Public Class SolutionSource
                 e.CancelEdit = True
         End Select
 
-        ' Mono begins the edit at the press of a click on the selected node, so a double-click's second press fell
-        ' into the edit box; as on Windows, the edit waits out the double-click time and a double-click stops it.
+        DelayLabelEdit(e)
+    End Sub
+
+    ''' <summary>
+    ''' Mono begins the edit at the press of a click on the selected node, so a double-click's second press fell
+    ''' into the edit box; as on Windows, the edit waits out the double-click time and a double-click stops it
+    ''' (the Repositories explorer's too).
+    ''' </summary>
+    Friend Shared Sub DelayLabelEdit(ByVal e As System.Windows.Forms.NodeLabelEditEventArgs)
         If Not e.CancelEdit AndAlso Control.MouseButtons = MouseButtons.Left Then
             e.CancelEdit = True
             mvarLabelEditTimer.Interval = SystemInformation.DoubleClickTime
@@ -46,9 +53,10 @@ Partial Public Class SolutionSource
         End If
     End Sub
 
-    Private Sub mvarLabelEditTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mvarLabelEditTimer.Tick
+    Private Shared Sub mvarLabelEditTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mvarLabelEditTimer.Tick
+        Dim MyTree As TreeView = CType(mvarLabelEditTimer.Tag, TreeNode).TreeView
         mvarLabelEditTimer.Stop()
-        If Me.LabelEdit AndAlso mvarLabelEditTimer.Tag Is Me.SelectedNode Then Me.SelectedNode.BeginEdit()
+        If MyTree IsNot Nothing AndAlso MyTree.LabelEdit AndAlso mvarLabelEditTimer.Tag Is MyTree.SelectedNode Then MyTree.SelectedNode.BeginEdit()
     End Sub
 
     Private Sub SolutionSource_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)

@@ -19,7 +19,7 @@ Partial Public Class SolutionSource
     Private mvarPPCopyObject As PPCopyObject
     Private mvarFindNode As TreeNode
     Private mvarCaller As IPowerPanel
-    Private WithEvents mvarLabelEditTimer As New System.Windows.Forms.Timer
+    Friend Shared WithEvents mvarLabelEditTimer As New System.Windows.Forms.Timer
 #End Region
 
 #Region " Class Constructor "

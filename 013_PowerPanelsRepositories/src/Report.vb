@@ -121,6 +121,7 @@ Public Class Report
           MyError = CType(Result.LastError, ApplicationError)
         Else
           AddOK = True
+          Me.ObjectName = MyNewName
         End If
       Else
       End If

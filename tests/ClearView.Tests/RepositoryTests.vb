@@ -166,24 +166,29 @@ Public Class RepositoryTests
         Assert.DoesNotContain(MyRepository.ReportGroups.Cast(Of ReportGroup), Function(g) g.ObjectName = "Sales " & mvarName)
     End Sub
 
+    ' The sample pivot designed and published into the subgroup Monthly of the group Published; the report's node.
+    Private Function Publish() As TreeNode
+        NewGroup(Connect("PowerPanels1"), "Published " & mvarName)
+        NewGroup(Find("Published " & mvarName), "Monthly " & mvarName)
+        DesignSamplePivot()
+        OnDialog("FormRepositoryReport", Sub(f)
+                                              Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
+                                              OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Monthly " & mvarName))
+                                              f.BeginInvoke(Sub()
+                                                                Member(f, "btnSelectParent").PerformClick()
+                                                                Member(f, "ButtonOK").PerformClick()
+                                                            End Sub)
+                                          End Sub)
+        Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
+        Return Find("Dashboard " & mvarName)
+    End Function
+
     <Fact>
     Public Sub APublishedReportOpensAgainFromTheExplorerWithItsPivotAndIsSharedWithAUserGroup()
         Try
-            Dim MyServer As TreeNode = Connect("PowerPanels1")
-            NewGroup(MyServer, "Published " & mvarName)
-            NewGroup(Find("Published " & mvarName), "Monthly " & mvarName)
-            DesignSamplePivot()
+            Dim MyReport As TreeNode = Publish()
+            Dim MyServer As TreeNode = MyReport.Parent.Parent.Parent
             Dim MyCells As String() = Cells()
-            OnDialog("FormRepositoryReport", Sub(f)
-                                                  Member(f, "txtDisplayName").Text = "Dashboard " & mvarName
-                                                  OnDialog("FormSelectRepositoryReportGroup", Sub(s) PickGroup(s, "Monthly " & mvarName))
-                                                  f.BeginInvoke(Sub()
-                                                                    Member(f, "btnSelectParent").PerformClick()
-                                                                    Member(f, "ButtonOK").PerformClick()
-                                                                End Sub)
-                                              End Sub)
-            Member(mvarWindow, "RBPublishPowerPanelsRepository").PerformClick()
-            Dim MyReport As TreeNode = Find("Dashboard " & mvarName)
             Assert.Contains("<", CType(MyReport.Tag, Report).Command)
             ' Published into a subgroup, it shows under the subgroup's node, once.
             Assert.Equal("Monthly " & mvarName, MyReport.Parent.Text)
@@ -210,6 +215,34 @@ Public Class RepositoryTests
             MenuClick(MyReport, "Share with")
             Assert.Contains("admin", MyAdministrators)
             Assert.Equal(MyShares + 1, CLng(MyServerObject.ExecuteDataSet("SELECT COUNT(*) FROM ReportPermissions").DataTable.Rows(0)(0)))
+        Finally
+            Unregister()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Issue 71: after the menu's Rename, a real double-click on the selected report opens it and begins no rename (Mono
+    ''' began one at the first press, and the second fell into the edit box).
+    ''' </summary>
+    <Fact>
+    Public Sub ADoubleClickOnTheSelectedReportAfterARenameOpensIt()
+        Try
+            Dim MyReport As TreeNode = Publish()
+            Member(mvarWindow, "RBCloseAllDocuments").PerformClick()
+            Dim MyPanelButton As Control = CType(Member(Member(Member(mvarWindow, "C1PanelRepository"), "Button"), "mControl"), Control)
+            DashboardTests.MouseClick(MyPanelButton.Parent, MyPanelButton.Bounds, 1)
+            MenuClick(MyReport, "Rename")
+            Process.Start("xdotool", "type ""Renamed " & mvarName & """").WaitForExit()
+            Process.Start("xdotool", "key Return").WaitForExit()
+            Wait()
+            Assert.Equal("Renamed " & mvarName, MyReport.Text)
+            MyReport.EnsureVisible()
+            Dim MyPoint As Drawing.Point = Explorer.PointToScreen(New Drawing.Point(MyReport.Bounds.X + 5, MyReport.Bounds.Y + MyReport.Bounds.Height \ 2))
+            ' Not waited for: the window takes the first press before the second comes, as from a user's hand.
+            Process.Start("xdotool", String.Format("mousemove {0} {1} click --repeat 2 --delay 150 1", MyPoint.X, MyPoint.Y))
+            Wait()
+            Assert.False(MyReport.IsEditing)
+            Assert.StartsWith("Repository " & mvarName, CType(mvarWindow.CurrentDocument, Control).Text)
         Finally
             Unregister()
         End Try
