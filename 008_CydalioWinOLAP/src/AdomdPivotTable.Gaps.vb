@@ -123,11 +123,15 @@ Partial Public Class AdomdPivotTable
     ''' and its parser hierarchy's view and visual totals, the axis showing measures marked so (the
     ''' main window's cascade reads them through PrepareHierarchies, the header counts through
     ''' FixedRowCount/FixedColCount, the measures' axis through MeasureAxis), and its size (the
-    ''' main window's status bar reads RowCount, ColumnCount and CellCount).
+    ''' main window's status bar reads RowCount, ColumnCount and CellCount). A table without a parser builder
+    ''' of its columns (typed MDX) gets one of the cube holding each column and row hierarchy's set of its axis
+    ''' as an MDX member, as the first commit's reader (.47.2) made it: the MDX Builder opens on it.
     ''' </summary>
     Private Sub ExtractPivotAxes()
         Dim MyCube As Cydalio.Connectors.Olap.Cube = TryCast(Me.Cube, Cydalio.Connectors.Olap.Cube)
         If mvarPivotData Is Nothing OrElse mvarCellSet Is Nothing OrElse MyCube Is Nothing Then Exit Sub
+        Dim IsNewBuilder As Boolean = mvarParserBuilder Is Nothing OrElse mvarParserBuilder.ColumnParser.ParserHierarchies.Count = 0
+        If IsNewBuilder Then mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(MyCube)
         For MyIndex As Integer = 0 To mvarCellSet.Axes.Count - 1
             If mvarPivotData.PivotAxes.Count <= MyIndex Then mvarPivotData.PivotAxes.Add(String.Empty)
             Dim MyHierarchies As Cydalio.Olap.Data.PivotHierarchies = mvarPivotData.PivotAxes(MyIndex).PivotHierarchies
@@ -142,6 +146,7 @@ Partial Public Class AdomdPivotTable
                 Next
             Next
             For Each MyPivotHierarchy As Cydalio.Olap.Data.PivotHierarchy In MyHierarchies
+                If IsNewBuilder AndAlso MyIndex < 2 AndAlso Not String.IsNullOrEmpty(mvarPivotData.PivotAxes(MyIndex).MDX) Then Me.GetAxisParser(CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)).AddParserObject(New Cydalio.OlapParser.ParserObject(New Cydalio.Connectors.Olap.CVMdxMember(MyPivotHierarchy.Hierarchy, mvarPivotData.PivotAxes(MyIndex).Member(MyPivotHierarchy.Hierarchy))))
                 Dim MyParserHierarchy As Cydalio.OlapParser.ParserHierarchy = If(mvarParserBuilder Is Nothing, Nothing, Me.GetAxisParser(CType(MyIndex, Cydalio.Olap.Data.PivotAxisIndex)).ParserHierarchies(MyPivotHierarchy.UniqueName))
                 If MyParserHierarchy IsNot Nothing Then MyPivotHierarchy.DisplayMode = MyParserHierarchy.DisplayMode : MyPivotHierarchy.VisualTotals = MyParserHierarchy.VisualTotals
             Next

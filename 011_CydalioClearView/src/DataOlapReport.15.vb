@@ -130,6 +130,14 @@ Partial Public Class DataOlapReport
 				kpi.Tag = MyParserObject.ServerObject
 				kpi.Checked = True
 				Items.Add(kpi)
+
+			Case MyParserObject.ServerObject.GetType Is GetType(CVMdxMember)
+				Dim mdx As New ListViewItem()
+				mdx.ImageIndex = 90
+				mdx.Text = CType(MyParserObject.ServerObject, CVMdxMember).Caption
+				mdx.Tag = MyParserObject.ServerObject
+				mdx.Checked = True
+				Items.Add(mdx)
 		End Select
 
 	End Sub

@@ -12,6 +12,12 @@ Namespace Connectors.Olap
         Private mvarMdx As String
         Private mvarHierarchy As Hierarchy
 
+        ''' <summary>The member of the hierarchy that the MDX expression gives.</summary>
+        Public Sub New(ByVal MyHierarchy As Hierarchy, ByVal MyMdx As String)
+            mvarHierarchy = MyHierarchy
+            mvarMdx = MyMdx
+        End Sub
+
         Public ReadOnly Property Hierarchy As Hierarchy
             Get
                 Return mvarHierarchy

@@ -733,6 +733,15 @@ Namespace Olap.Data
         End Function
 
         ''' <summary>
+        ''' The set of the hierarchy's members on the axis, as MDX: the axis set when the hierarchy is the axis's
+        ''' one, else its extract (the first commit's result reader parses it into an MDX member of the hierarchy).
+        ''' </summary>
+        Public Function Member(ByVal MyHeirarchy As Cydalio.Connectors.Olap.Hierarchy) As String
+            If Me.PivotHierarchies.Count <= 1 Then Return Me.NoDimensionPropertiesString
+            Return Cydalio.Common.Constants.CommonRoutines.OptimizeMdxCommand(Me.GetExtractString(MyHeirarchy))
+        End Function
+
+        ''' <summary>
         ''' Set only by callers. Parsing the MDX never changes this flag.
         ''' </summary>
         Public Property IsMeasuresDefined As Boolean Implements IPivotAxis.IsMeasuresDefined
