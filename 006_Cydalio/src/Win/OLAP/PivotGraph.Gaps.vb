@@ -78,7 +78,20 @@ Namespace Win.OLAP
             If Me.PivotGraphData Is Nothing OrElse Me.PivotGraphData.Data Is Nothing Then Return
             Dim MyAxis As Axis = Me.ChartArea.AxisY
             MyAxis.AnnoMethod = AnnotationMethodEnum.Values
-            MyAxis.AnnoFormat = CType(Me.AxisYFormat, FormatEnum)
+            ' Scale codes: 0 default, 1 thousands, 2 millions, 3 billions; each comma before the
+            ' point divides by 1000, so 92100 shows as "92.10 K".
+            MyAxis.AnnoFormat = FormatEnum.NumericManual
+            Select Case Me.AxisYFormat
+                Case 1
+                    MyAxis.AnnoFormatString = "#,#0,.00 K"
+                Case 2
+                    MyAxis.AnnoFormatString = "#,#0,,.00 M"
+                Case 3
+                    MyAxis.AnnoFormatString = "#,#0,,,.00 B"
+                Case Else
+                    MyAxis.AnnoFormat = FormatEnum.NumericGeneral
+                    MyAxis.AnnoFormatString = String.Empty
+            End Select
             MyAxis.Compass = CompassEnum.West
             MyAxis.AutoMin = Me.PivotGraphData.MinY >= 0.0R
             MyAxis.Min = If(Me.PivotGraphData.MinY < 0.0R, Me.PivotGraphData.MinY, 0.0R)
