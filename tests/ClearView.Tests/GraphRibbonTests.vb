@@ -276,6 +276,19 @@ Public Class GraphRibbonTests
         MyLists(0).HideDropDown()
     End Sub
 
+    ''' <summary>Issue 69: a scale toggle of Axes > Primary Vertical Axis leaves the value labels on the side chosen there (real clicks).</summary>
+    <Fact>
+    Public Sub AScaleToggleKeepsTheValueLabelsOnTheSideChosen()
+        RibbonItem(Of RibbonSplitButton)(GroupItems(ExecuteSampleReport()), "RSBPivotGraph2D").Items.Cast(Of RibbonItem)().Single(Function(i) i.Text = "Quantity").PerformClick()
+        For Each MyName As String In {"RTBAxisYLabelsRight", "RTBAxisYFormatMillions"}
+            Dim MyLists As ToolStripDropDownItem() = OpenHorizontalGridLines("RMGraphAxes", "RMAxisY")
+            Dim MyToggle As ToolStripItem = StripItem(CType(MyLists(1).Tag, RibbonMenu).Items.OfType(Of RibbonToggleGroup)().SelectMany(Function(g) g.Items.Cast(Of RibbonItem)()).Single(Function(i) i.Name = MyName))
+            DashboardTests.MouseClick(MyToggle.Owner, MyToggle.Bounds, 1)
+        Next
+        Assert.Equal(2, mvarWindow.PivotGraph.AxisYFormat)
+        Assert.Equal(C1.Win.C1Chart.CompassEnum.East, mvarWindow.PivotGraph.ChartArea.AxisY.Compass)
+    End Sub
+
     ''' <summary>Issue 64: the Gridlines list at the screen's right edge opens Primary Horizontal Axis on its left, on the screen, not over it.</summary>
     <Fact>
     Public Sub AListWithNoRoomRightOfItsListOpensOnItsLeft()

@@ -71,8 +71,8 @@ Namespace Win.OLAP
         End Sub
 
         ''' <summary>
-        ''' Sets the primary value axis on the west side: its range from the data (the stacked
-        ''' maximum for stacked groups), values annotated in the format chosen for it.
+        ''' Sets the primary value axis, on the side the user chose: its range from the data (the
+        ''' stacked maximum for stacked groups), values annotated in the format chosen for it.
         ''' </summary>
         Public Overridable Sub SetAxisYForGraph()
             If Me.PivotGraphData Is Nothing OrElse Me.PivotGraphData.Data Is Nothing Then Return
@@ -92,7 +92,6 @@ Namespace Win.OLAP
                     MyAxis.AnnoFormat = FormatEnum.NumericGeneral
                     MyAxis.AnnoFormatString = String.Empty
             End Select
-            MyAxis.Compass = CompassEnum.West
             MyAxis.AutoMin = Me.PivotGraphData.MinY >= 0.0R
             MyAxis.Min = If(Me.PivotGraphData.MinY < 0.0R, Me.PivotGraphData.MinY, 0.0R)
             MyAxis.AutoMax = False
