@@ -9,14 +9,25 @@ Partial Public Class DockMultiReport
     End Function
 
     ''' <summary>
-    ''' Writes the document's sheets, linked parameters, comments and cascading flag into MySource
-    ''' (its XML is rebuilt and the file written), then each panel's query into the query of the
-    ''' file's panel of the same ID (IQuery.SaveQuery: a rank trend table writes its rank analysis)
-    ''' and the file again; MySource becomes the document's file. Its sheets are read again from what was written (the
-    ''' panels it held were read before the queries were written into it: a web page panel kept no address).
+    ''' Writes the document into MySource (WriteReportFile); MySource becomes the document's file.
     ''' </summary>
     Public Overrides Sub Save(ByRef MySource As Solutions.SolutionFile)
         If MySource Is Nothing Then Exit Sub
+        Me.WriteReportFile(MySource)
+        mvarSolutionFile = MySource
+        ' The save has ended as a run does: the status bar shows the document under its file's name.
+        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.Completed, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Writes the document's sheets, linked parameters, comments and cascading flag into MySource
+    ''' (its XML is rebuilt and the file written), then each panel's query into the query of the
+    ''' file's panel of the same ID (IQuery.SaveQuery: a rank trend table writes its rank analysis)
+    ''' and the file again; the document keeps its own file (Publish reads a report's XML so). The file's sheets are read
+    ''' again from what was written (the panels it held were read before the queries were written into it: a web page
+    ''' panel kept no address).
+    ''' </summary>
+    Friend Sub WriteReportFile(ByVal MySource As Solutions.SolutionFile)
         MySource.ReCreateDocument(Me.GetReportSheetTypes(), mvarLinkedParameters, mvarComments, Me.AllowCascading)
         Dim myReportPanels As List(Of Solutions.ReportPanel) = MySource.ReportSheets.SelectMany(Function(s) s.ReportGroups).SelectMany(Function(g) g.ReportPanels).ToList()
         For Each mySheet As Win.OLAP.Source.CVReportSheet In Me.CVReportSheets
@@ -32,9 +43,6 @@ Partial Public Class DockMultiReport
         Next
         MySource.SaveDocument()
         MySource.ReportSheets.Clear()
-        mvarSolutionFile = MySource
-        ' The save has ended as a run does: the status bar shows the document under its file's name.
-        OnRaiseCurrentEvent(Win.OLAP.Source.CVDocumentEvents.Completed, Nothing)
     End Sub
 
     ''' <summary>

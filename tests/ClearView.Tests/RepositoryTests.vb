@@ -187,6 +187,9 @@ Public Class RepositoryTests
     Public Sub APublishedReportOpensAgainFromTheExplorerWithItsPivotAndIsSharedWithAUserGroup()
         Try
             Dim MyReport As TreeNode = Publish()
+            ' The unsaved report stays unsaved, under no file in the status bar.
+            Assert.Null(mvarWindow.CurrentDocument.SolutionFile)
+            Assert.Equal("(No document)", CType(Member(mvarWindow, "DocumentLabel"), C1.Win.C1Ribbon.RibbonItem).Text)
             Dim MyServer As TreeNode = MyReport.Parent.Parent.Parent
             Dim MyCells As String() = Cells()
             Assert.Contains("<", CType(MyReport.Tag, Report).Command)
