@@ -66,7 +66,8 @@ Partial Public MustInherit Class CVReportSheet
 
     ' Paste (011's paste menus): a copied table's parser builder becomes a pivot table of that query
     ' in the current panel, and a copied panel's query is made again there, as a drop on the panel
-    ' does (the left-out DropItemOnCurrentPanel(ParserBuilder/SmartPanel)).
+    ' does (the left-out DropItemOnCurrentPanel(ParserBuilder/SmartPanel)); a table whose builder gives no MDX (a typed
+    ' query's) is made again from its pivot data.
     Public Sub Paste(ByVal MyData As Object)
         Select Case True
             Case TypeOf MyData Is Cydalio.OlapParser.ParserBuilder
@@ -76,7 +77,7 @@ Partial Public MustInherit Class CVReportSheet
                 Select Case True
                     Case TypeOf MyContent Is PivotTable
                         Dim MyTable As PivotTable = CType(MyContent, PivotTable)
-                        If MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.ParserBuilder IsNot Nothing Then
+                        If MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.ParserBuilder IsNot Nothing AndAlso Not String.IsNullOrEmpty(CStr(MyTable.ParserBuilder)) Then
                             Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.ParserBuilder))
                         ElseIf MyTable.QueryDataSource IsNot Nothing AndAlso MyTable.PivotData IsNot Nothing Then
                             Me.ShowOnCurrentPanel(AdomdPivotTable.CreateInstance(MyTable.QueryDataSource, MyTable.PivotData.Clone()))
