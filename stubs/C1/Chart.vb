@@ -1481,7 +1481,10 @@ Namespace C1.Win.C1Chart
                     Dim v = yr.Item1 + k * (yr.Item2 - yr.Item1) / 4
                     Dim y = py(v)
                     DrawGrid(g, yAxis.GridMajor, mPlotRect.Left, y, mPlotRect.Right, y)
-                    If k < 4 Then DrawGrid(g, yAxis.GridMinor, mPlotRect.Left, py(v + (yr.Item2 - yr.Item1) / 8), mPlotRect.Right, py(v + (yr.Item2 - yr.Item1) / 8))
+                    If k < 4 Then
+                        Dim yMinor = py(v + (yr.Item2 - yr.Item1) / 8)
+                        DrawGrid(g, yAxis.GridMinor, mPlotRect.Left, yMinor, mPlotRect.Right, yMinor)
+                    End If
                     Dim t = yAxis.Format(v), w = TextRenderer.MeasureText(t, Font).Width
                     If yAxis.TickLabels <> TickLabelsEnum.None Then mWidestLabel = Math.Max(mWidestLabel, w)
                     Dim x = If(Side(yAxis) = CompassEnum.East, mPlotRect.Right + 2, mPlotRect.Left - 2 - w)
@@ -1491,8 +1494,9 @@ Namespace C1.Win.C1Chart
             ' x grid: major lines at the categories, minor lines halfway between them
             If ChartArea.AxisX.Visible Then
                 For i = 0 To n - 1
-                    DrawGrid(g, ChartArea.AxisX.GridMajor, px(i + If(isBar, 0.5, 0)), mPlotRect.Top, px(i + If(isBar, 0.5, 0)), mPlotRect.Bottom)
-                    If i < n - 1 Then DrawGrid(g, ChartArea.AxisX.GridMinor, px(i + If(isBar, 1, 0.5)), mPlotRect.Top, px(i + If(isBar, 1, 0.5)), mPlotRect.Bottom)
+                    Dim xMajor = px(i + If(isBar, 0.5, 0)), xMinor = px(i + If(isBar, 1, 0.5))
+                    DrawGrid(g, ChartArea.AxisX.GridMajor, xMajor, mPlotRect.Top, xMajor, mPlotRect.Bottom)
+                    If i < n - 1 Then DrawGrid(g, ChartArea.AxisX.GridMinor, xMinor, mPlotRect.Top, xMinor, mPlotRect.Bottom)
                 Next
             End If
             ' x annotation: value labels or point numbers, below the plot or above it
