@@ -330,6 +330,9 @@ Namespace C1.Win.C1InputPanel
             If Collapsible Then Collapsed = Not Collapsed
             MyBase.OnClick(e)
         End Sub
+        Public Overrides Function ToString() As String
+            Return Text
+        End Function
     End Class
 
     Public Class InputTextBox
@@ -448,6 +451,8 @@ Namespace C1.Win.C1InputPanel
             MyBase.New(New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDown})
             Items = New InputComponentCollection(AddressOf FillList)
             AddHandler Combo.SelectedIndexChanged, AddressOf OnSelectedIndexChanged
+            ' A user's pick in the list clicks the option; an index set by code does not.
+            AddHandler Combo.SelectionChangeCommitted, Sub(s, e) SelectedOption?.RaiseClick()
         End Sub
         Private ReadOnly Property Combo As ComboBox
             Get
@@ -468,7 +473,6 @@ Namespace C1.Win.C1InputPanel
             If now IsNot Nothing Then
                 now.OnCheckedChanged()
                 now.OnSelected()
-                now.RaiseClick()
             End If
             mPrevious = now
             RaiseEvent SelectedIndexChanged(Me, e)
