@@ -5,9 +5,10 @@ Imports Xunit
 
 ''' <summary>
 ''' The cube connection dialog under Xvfb: connecting to the server its input panel names lists the
-''' server's databases and the first database's cubes by name; a cube picked there names the data
-''' source, and OK (on the ribbon status bar), enabled once the database and cube are picked, registers
-''' the new data source with the solution.
+''' server's databases and the first database's cubes by name under their header's caption; a click
+''' on the header picks no cube, a cube picked there with the mouse names the data source, and OK (on
+''' the ribbon status bar), enabled once the database and cube are picked, registers the new data
+''' source with the solution.
 ''' </summary>
 Public Class CubeConnectionDialogTests
 
@@ -26,8 +27,24 @@ Public Class CubeConnectionDialogTests
                 MyItem("CboServers").Text = "SampleCube.xml"
                 CType(MyItem("ButtonConnect"), InputButton).PerformClick()
                 Assert.Equal({"Sales Sample"}, CType(MyItem("cboDatabases"), InputComboBox).Items.Select(Function(o) o.Text))
-                Dim MyCubes As InputComboBox = CType(MyItem("cboCubes"), InputComboBox)
-                MyCubes.SelectedIndex = MyCubes.Items.IndexOf(MyCubes.Items.OfType(Of InputOption)().Single(Function(o) o.Text = "Sales"))
+                ' The cube list is opened and an entry (0 the header, 1 Sales) clicked with the mouse (xdotool), as a user does.
+                Dim MyCubes As ComboBox = CType(MyItem("cboCubes").Control, ComboBox)
+                Dim MyPick = Sub(MyIndex As Integer)
+                                 For Each MyPoint As Drawing.Point In {New Drawing.Point(MyCubes.Width - 8, MyCubes.Height \ 2), New Drawing.Point(40, MyCubes.Height + MyCubes.ItemHeight * MyIndex + MyCubes.ItemHeight \ 2 + 1)}
+                                     MyPoint = MyCubes.PointToScreen(MyPoint)
+                                     Process.Start("xdotool", String.Format("mousemove {0} {1} click 1", MyPoint.X, MyPoint.Y)).WaitForExit()
+                                     For i As Integer = 1 To 40
+                                         Application.DoEvents()
+                                         Threading.Thread.Sleep(10)
+                                     Next
+                                 Next
+                             End Sub
+                Assert.Equal({"Cubes", "Sales"}, MyCubes.Items.Cast(Of Object)().Select(Function(o) MyCubes.GetItemText(o)))
+                MyPick(0)
+                Assert.Equal("Cubes", MyCubes.Text)
+                Assert.Equal("", MyItem("txtDSName").Text)
+                Assert.False(MyOK.Enabled)
+                MyPick(1)
 
                 Assert.Equal("Sales(Sales Sample.SampleCube.xml)", MyItem("txtDSName").Text)
                 Assert.True(MyOK.Enabled)
