@@ -46,6 +46,8 @@ Public Class RepositoryTests
     End Property
 
     Private mvarRegisterEnabled As Boolean
+    ' The name box after Connect, then after the pick of the database.
+    Private mvarNames As List(Of String)
 
     ' The ribbon's Connect: the connection dialog with the login typed in; the explorer's node of the repository.
     Private Function Connect(ByVal MyPassword As String) As TreeNode
@@ -61,7 +63,15 @@ Public Class RepositoryTests
                                                  Next
                                                  Wait()
                                                  Member(f, "ButtonSelectDatabase").PerformClick()
-                                                 Member(f, "CboDatabases").Text = "PowerPanelsRepository"
+                                                 ' The user opens the database list and picks PowerPanelsRepository with real clicks (xdotool).
+                                                 mvarNames = New List(Of String) From {CStr(Member(f, "txtDSName").Text)}
+                                                 Dim MyList As ComboBox = CType(Member(Member(f, "CboDatabases"), "Control"), ComboBox)
+                                                 Dim MyIndex As Integer = MyList.FindStringExact("PowerPanelsRepository")
+                                                 If MyIndex >= 0 Then
+                                                     DashboardTests.MouseClick(MyList, New Drawing.Rectangle(MyList.Width - 16, 0, 16, MyList.Height), 1)
+                                                     DashboardTests.MouseClick(MyList, New Drawing.Rectangle(0, MyList.Height + 2 + MyIndex * MyList.ItemHeight, 60, MyList.ItemHeight), 1)
+                                                     mvarNames.Add(CStr(Member(f, "txtDSName").Text))
+                                                 End If
                                                  Member(f, "txtDSName").Text = "Repository " & mvarName
                                                  ' A wrong login lists no database, so Register stays disabled: the user cancels.
                                                  mvarRegisterEnabled = CBool(Member(f, "ButtonOK").Enabled)
@@ -124,11 +134,15 @@ Public Class RepositoryTests
                              End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Issue 74: Connect fills no name from the first database listed; the user's pick of PowerPanelsRepository does.
+    ''' </summary>
     <Fact>
     Public Sub TheRepositoryConnectsWithTheReadmeLoginAsAnAdministratorAndRefusesAWrongPassword()
         Assert.Null(Connect("wrong"))
         Assert.False(mvarRegisterEnabled)
         Dim MyNode As TreeNode = Connect("PowerPanels1")
+        Assert.Equal({"", "PowerPanelsRepository(localhost)"}, mvarNames)
         Dim MyRepository As PowerPanelsRepository = CType(MyNode.Tag, PowerPanelsRepository)
         Assert.True(MyRepository.Authenticated)
         Assert.True(MyRepository.IsAdmin)
