@@ -16,13 +16,14 @@ Public Class CPOdbcServer
             ' Try.
             Do
                 Try
-                    Dim odbcConnection As New System.Data.Odbc.OdbcConnection(ConnectionString)
-                    AddHandler odbcConnection.StateChange, AddressOf OnConnectionStateChange
-                    odbcConnection.Open()
-                    If odbcConnection.State = ConnectionState.Open Then
-                        functionReturnValue = True
-                        Exit Do
-                    End If
+                    Using odbcConnection As New System.Data.Odbc.OdbcConnection(ConnectionString)
+                        AddHandler odbcConnection.StateChange, AddressOf OnConnectionStateChange
+                        odbcConnection.Open()
+                        If odbcConnection.State = ConnectionState.Open Then
+                            functionReturnValue = True
+                            Exit Do
+                        End If
+                    End Using
                 Catch odbeEx As System.InvalidOperationException
                     Dim error_Renamed As System.InvalidOperationException = odbeEx
                 Catch dbeEx As System.Data.Odbc.OdbcException
