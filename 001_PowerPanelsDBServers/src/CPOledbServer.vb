@@ -47,6 +47,10 @@ Public Class CPOledbServer
         Catch ex As InvalidOperationException
         Catch ex As OleDbException
 
+        Finally
+            If Not mvarTestConn Is Nothing Then
+                mvarTestConn.Dispose()
+            End If
         End Try
         Return False
     End Function
@@ -134,6 +138,7 @@ Public Class CPOledbServer
             End Try
 
         Catch ex As Exception
+            retValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
 
 
@@ -227,7 +232,7 @@ Public Class CPOledbServer
 
             End Try
         Catch ex As Exception
-
+            retValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
         Return retValue
 
