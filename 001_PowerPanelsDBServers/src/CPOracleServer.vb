@@ -19,10 +19,15 @@ Public NotInheritable Class CPOracleServer
             ' The handler is attached before Open so the change to Open is reported to
             ' OnConnectionStateChange.
             AddHandler MyConn.StateChange, New System.Data.StateChangeEventHandler(AddressOf OnConnectionStateChange)
-            MyConn.Open()
-            If MyConn.State = ConnectionState.Open Then
-                Return True
-            End If
+            Try
+                MyConn.Open()
+                If MyConn.State = ConnectionState.Open Then
+                    Return True
+                End If
+            Finally
+                MyConn.Dispose()
+                RemoveHandler MyConn.StateChange, New System.Data.StateChangeEventHandler(AddressOf OnConnectionStateChange)
+            End Try
         Catch MyException As InvalidOperationException
         Catch MyException As OracleException
         End Try
