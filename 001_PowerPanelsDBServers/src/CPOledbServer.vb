@@ -251,17 +251,17 @@ Public Class CPOledbServer
             Case OleDBProviderExtraEnum.THOT_IBMDB2count
                 mvarConnectionString = mvarConnectionString & "Provider=IBMDA400;"
                 mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
-                mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
             Case Cydalio.Common.Constants.OleDBProviderEnum.Sybase
                 mvarConnectionString = mvarConnectionString & "Provider=SNAOLEDB;"
                 mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
-                mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
             Case OleDBProviderExtraEnum.UDABIServerV5_teraData
                 mvarConnectionString = mvarConnectionString & "Provider=ADSDSOObject;"
-                mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
             Case OleDBProviderExtraEnum.TERADATA_Value
                 ' With no URL the string names a Provider and Data Source. With a URL it gives URL
                 ' and Database in their place, and ServerName supplies Database.
@@ -269,15 +269,15 @@ Public Class CPOledbServer
                     mvarConnectionString = mvarConnectionString & "Provider=Commerce.DSO.1;"
                     mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
                     mvarConnectionString = mvarConnectionString & "Catalog=DWSchema;"
-                    mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                    mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                    mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                    mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 Else
                     mvarConnectionString = mvarConnectionString & "URL=" & Me.mvarURL & ";"
                     mvarConnectionString = mvarConnectionString & "Database=" & Me.ServerName & "; "
                     mvarConnectionString = mvarConnectionString & "Catalog=DWSchema;"
-                    mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                    mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                    mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                    mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 End If
             Case OleDBProviderExtraEnum.OraOleDb_Oracle
@@ -285,15 +285,15 @@ Public Class CPOledbServer
                     mvarConnectionString = mvarConnectionString & "Provider=Commerce.DSO.1;"
                     mvarConnectionString = mvarConnectionString & "Data Source=" & Me.ServerName & "; "
                     mvarConnectionString = mvarConnectionString & "Catalog=DWSchema;"
-                    mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                    mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                    mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                    mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 Else
                     mvarConnectionString = mvarConnectionString & "URL=" & Me.mvarURL & ";"
                     mvarConnectionString = mvarConnectionString & "Database=" & Me.ServerName & "; "
                     mvarConnectionString = mvarConnectionString & "Catalog=DWSchema;"
-                    mvarConnectionString = mvarConnectionString & "User ID=" & Me.UserName & "; "
-                    mvarConnectionString = mvarConnectionString & "Password=" & Me.Password & "; "
+                    mvarConnectionString = mvarConnectionString & "User ID=" & QuoteConnectionValue(Me.UserName) & "; "
+                    mvarConnectionString = mvarConnectionString & "Password=" & QuoteConnectionValue(Me.Password) & "; "
                     mvarConnectionString = mvarConnectionString & "FastLoad=True;"
                 End If
             Case OleDBProviderExtraEnum.ADS_AdvantageDatabase_Server

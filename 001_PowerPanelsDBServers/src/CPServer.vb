@@ -80,6 +80,9 @@ Public MustInherit Class CPServer
                     ' Source key. Otherwise the earlier value stays.
                     If MyConnectionStringBuilder.ContainsKey("Data Source") Then
                         mvarServerName = CStr(MyConnectionStringBuilder("Data Source"))
+                        If mvarUserRegistered Then
+                            SetConnectString()
+                        End If
                     End If
                 Case ServerEnum.OracleServer
 
@@ -156,10 +159,16 @@ Public MustInherit Class CPServer
                 mvarConnectionString &= "Data Source=" & ServerName & "; "
                 mvarConnectionString &= "Initial Catalog=" & DatabaseName & "; "
                 mvarConnectionString &= "Persist Security Info=True;"
-                mvarConnectionString &= "User ID=" & UserName & "; "
-                mvarConnectionString &= "Password=" & Password & "; "
+                mvarConnectionString &= "User ID=" & QuoteConnectionValue(UserName) & "; "
+                mvarConnectionString &= "Password=" & QuoteConnectionValue(Password) & "; "
         End Select
     End Sub
+
+    Protected Shared Function QuoteConnectionValue(ByVal MyValue As String) As String
+        If MyValue Is Nothing Then Return String.Empty
+        If MyValue.IndexOfAny(New Char() {";"c, "="c, "'"c, """"c}) < 0 AndAlso MyValue.Trim() = MyValue Then Return MyValue
+        Return """" & MyValue.Replace("""", """""") & """"
+    End Function
 
 #End Region
 
