@@ -63,7 +63,7 @@ Public Class CPOdbcServer
                 If Not (odbcConnection Is Nothing) Then odbcConnection.Dispose()
             End Try
         Catch ex As Exception
-            Dim error_Renamed As Exception = ex
+            functionReturnValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
         Return functionReturnValue
     End Function
@@ -98,7 +98,7 @@ Public Class CPOdbcServer
                 If Not (odbcConnection Is Nothing) Then odbcConnection.Dispose()
             End Try
         Catch ex As Exception
-            Dim error_Renamed As Exception = ex
+            functionReturnValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
         Return functionReturnValue
     End Function
@@ -172,7 +172,7 @@ Public Class CPOdbcServer
                 If Not (odbcConnection Is Nothing) Then odbcConnection.Dispose()
             End Try
         Catch ex As Exception
-            Dim error_Renamed As System.Exception = ex
+            functionReturnValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
         Return functionReturnValue
     End Function

@@ -56,8 +56,8 @@ Public Class CPOledbServer
     End Function
 
     ''' <summary>
-    ''' Runs MyCommandText as plain SQL. Any exception is caught, and the returned PPReturn then
-    ''' keeps its initial RecordsAffected.
+    ''' Runs MyCommandText as plain SQL. Any exception is caught into LastError, and the returned
+    ''' PPReturn then keeps its initial RecordsAffected.
     ''' </summary>
     Public Overrides Function ExecuteNonQuery(ByVal MyCommandText As String) As PPReturn
         Dim mvarConn As OleDbConnection
@@ -91,6 +91,7 @@ Public Class CPOledbServer
             End Try
 
         Catch ex As Exception
+            retValue.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, ex, Me.GetType.Name)
         End Try
         Return retValue
     End Function

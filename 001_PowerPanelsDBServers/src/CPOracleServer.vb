@@ -59,6 +59,7 @@ Public NotInheritable Class CPOracleServer
                 If Not MyConn Is Nothing Then MyConn.Dispose()
             End Try
         Catch MyException As System.Exception
+            MyPPReturn.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, MyException, Me.GetType.Name)
         End Try
         Return MyPPReturn
     End Function
@@ -95,6 +96,7 @@ Public NotInheritable Class CPOracleServer
                 If Not MyConn Is Nothing Then MyConn.Dispose()
             End Try
         Catch MyException As System.Exception
+            MyPPReturn.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, MyException, Me.GetType.Name)
         End Try
         Return MyPPReturn
     End Function
@@ -122,8 +124,8 @@ Public NotInheritable Class CPOracleServer
 
         MyPPReturn = New PPReturn
         Dim MyDataReader As OracleDataReader = Nothing
-        ' Every exception is absorbed, so callers must judge success from the contents of the
-        ' returned PPReturn.
+        ' Every exception is absorbed into LastError, so callers judge success from the contents
+        ' of the returned PPReturn.
         Try
             MyConn = New OracleConnection(Me.ConnectionString)
             Try
@@ -184,6 +186,7 @@ Public NotInheritable Class CPOracleServer
                 If Not MyConn Is Nothing Then MyConn.Dispose()
             End Try
         Catch MyException As System.Exception
+            MyPPReturn.LastError = New Cydalio.Common.ErrorInfo.ApplicationError(Cydalio.Common.ErrorInfo.ErrorTypeEnum.DBMSError, Cydalio.Common.ErrorInfo.ErrorSeverityEnum.Critical, MyException, Me.GetType.Name)
         End Try
         Return MyPPReturn
 

@@ -21,13 +21,16 @@ Public NotInheritable Class CPSqlServer
         End If
 
         Try
-            Dim con As New SqlConnection(ConnectionString)
-            ' The handler is attached before Open so that the move to Open also raises
-            ' StateChange.
-            AddHandler con.StateChange, AddressOf OnConnectionStateChange
+            Using con As New SqlConnection(ConnectionString)
+                ' The handler is attached before Open so that the move to Open also raises
+                ' StateChange.
+                AddHandler con.StateChange, AddressOf OnConnectionStateChange
 
-            con.Open()
-            If con.State = ConnectionState.Open Then Return True
+                con.Open()
+                Dim isOpen As Boolean = (con.State = ConnectionState.Open)
+                RemoveHandler con.StateChange, AddressOf OnConnectionStateChange
+                If isOpen Then Return True
+            End Using
 
         Catch exInvalid As InvalidOperationException
         Catch ex As SqlException
@@ -61,6 +64,13 @@ Public NotInheritable Class CPSqlServer
             End Using
 
         Catch ex As Exception
+            Dim errApp As New ApplicationError(ErrorTypeEnum.DBMSError, _
+                                                ErrorSeverityEnum.Critical, _
+                                                65535, ex.Message, _
+                                                Me.GetType.Name, _
+                                                "ExecuteNonQuery")
+
+            If lstnrRets IsNot Nothing Then lstnrRets.LastError = errApp
         End Try
 
         Return lstnrRets
@@ -93,6 +103,13 @@ Public NotInheritable Class CPSqlServer
             End Using
 
         Catch ex As Exception
+            Dim errApp As New ApplicationError(ErrorTypeEnum.DBMSError, _
+                                                ErrorSeverityEnum.Critical, _
+                                                65535, ex.Message, _
+                                                Me.GetType.Name, _
+                                                "ExecuteDataSet")
+
+            If lstnrRets IsNot Nothing Then lstnrRets.LastError = errApp
         End Try
 
         Return lstnrRets
@@ -175,6 +192,13 @@ Public NotInheritable Class CPSqlServer
             End Using
 
         Catch ex As Exception
+            Dim errApp As New ApplicationError(ErrorTypeEnum.DBMSError, _
+                                                ErrorSeverityEnum.Critical, _
+                                                65535, ex.Message, _
+                                                Me.GetType.Name, _
+                                                "ExecuteReader")
+
+            If lResult IsNot Nothing Then lResult.LastError = errApp
         End Try
 
         Return lResult
