@@ -166,8 +166,8 @@ Public Class DBDatabaseMSSqlServer
 #End Region
 #Region "Methods"
     ''' <summary>
-    ''' Runs the text as is, with no parameters. Errors are swallowed, so RecordsAffected keeps its
-    ''' initial value on failure.
+    ''' Runs the text as is, with no parameters. Errors set LastError, and RecordsAffected keeps
+    ''' its initial value on failure.
     ''' </summary>
     Public Overrides Function ExecuteNonQuery(ByVal MyCommandText As String) As PPReturn
         Dim MyReturn As PPReturn = New PPReturn
@@ -185,7 +185,7 @@ Public Class DBDatabaseMSSqlServer
                 End If
             End Using
         Catch ex As Exception
-
+            MyReturn.LastError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.SystemException, ErrorInfo.ErrorSeverityEnum.Normal, ex, Me.GetType.Name)
         End Try
         Return MyReturn
     End Function
@@ -207,7 +207,7 @@ Public Class DBDatabaseMSSqlServer
                 End If
             End Using
         Catch ex As Exception
-
+            MyReturn.LastError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.SystemException, ErrorInfo.ErrorSeverityEnum.Normal, ex, Me.GetType.Name)
         End Try
         Return MyReturn
     End Function
@@ -262,6 +262,7 @@ Public Class DBDatabaseMSSqlServer
                 End If
             End Using
         Catch ex As Exception
+            MyReturn.LastError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.SystemException, ErrorInfo.ErrorSeverityEnum.Normal, ex, Me.GetType.Name)
         End Try
         Return MyReturn
     End Function
@@ -311,8 +312,9 @@ Public Class DBDatabaseMSSqlServer
                                     dr.Close()
                                 End If
                                 ' If the procedure leaves @success NULL, CBool throws. The
-                                ' exception is swallowed and IsSucess keeps its initial value,
-                                ' while the data set and RecordsAffected are already set.
+                                ' exception is caught into LastError and IsSucess keeps its
+                                ' initial value, while the data set and RecordsAffected are
+                                ' already set.
                                 MyReturn.IsSucess = CBool(cmd.Parameters("@success").Value)
                             End If
                         End If
@@ -320,7 +322,7 @@ Public Class DBDatabaseMSSqlServer
                 End If
             End Using
         Catch ex As Exception
-
+            MyReturn.LastError = New ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.SystemException, ErrorInfo.ErrorSeverityEnum.Normal, ex, Me.GetType.Name)
         End Try
         Return MyReturn
     End Function
