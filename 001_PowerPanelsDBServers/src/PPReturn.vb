@@ -143,7 +143,7 @@ Public Class PPReturn
         ' Unlike the other overloads, the DataSet is emptied before the null check and before
         ' reading. A Nothing reader or a failure midway therefore leaves no rows from an earlier
         ' call.
-        Me.DataSet.Clear()
+        Me.DataSet.Tables.Clear()
         If MySqlDataReader Is Nothing Then
             Exit Sub
         End If
@@ -187,6 +187,7 @@ Public Class PPReturn
             Me.DataSet.Tables.Add(schemaTable)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     '''--------------------------------------------------------------------------------
@@ -198,8 +199,8 @@ Public Class PPReturn
             Exit Sub
         End If
 
-        ' Any exception ends the copy silently and skips the Clear and Add below, so the DataSet
-        ' keeps whatever it held before the call.
+        ' Any exception ends the copy, skips the Clear and Add below and is passed on to the
+        ' caller, so the DataSet keeps whatever it held before the call.
         Try
             'Get the number of columns
             Dim fieldCount As Integer = MySqlDataReader.FieldCount
@@ -262,13 +263,13 @@ Public Class PPReturn
             Loop
 
             'Clear existing tables
-            Me.DataSet.Clear()
-            ' DataSet.Clear empties the rows of every table already held but keeps the tables. A
-            ' second call therefore adds this table after them, and DataTable still returns the
-            ' first table, now empty.
+            Me.DataSet.Tables.Clear()
+            ' Earlier tables are removed with their rows, so this table becomes the first and
+            ' only one.
             Me.DataSet.Tables.Add(schemaTable)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     '''--------------------------------------------------------------------------------
@@ -280,8 +281,8 @@ Public Class PPReturn
             Exit Sub
         End If
 
-        ' Any exception ends the copy silently and skips the Clear and Add below, so the DataSet
-        ' keeps its earlier contents.
+        ' Any exception ends the copy, skips the Clear and Add below and is passed on to the
+        ' caller, so the DataSet keeps its earlier contents.
         Try
             'Get the number of columns
             Dim fieldCount As Integer = MySqlDataReader.FieldCount
@@ -333,12 +334,13 @@ Public Class PPReturn
             Loop
 
             'Clear existing tables
-            Me.DataSet.Clear()
-            ' As in the Oracle overload, Clear keeps earlier tables, so this table is appended
-            ' after any left by a previous call.
+            Me.DataSet.Tables.Clear()
+            ' Earlier tables are removed with their rows, so this table becomes the first and
+            ' only one.
             Me.DataSet.Tables.Add(schemaTable)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     '''--------------------------------------------------------------------------------
@@ -350,8 +352,8 @@ Public Class PPReturn
             Exit Sub
         End If
 
-        ' Any exception ends the copy silently and skips the Clear and Add below, so the DataSet
-        ' keeps its earlier contents.
+        ' Any exception ends the copy, skips the Clear and Add below and is passed on to the
+        ' caller, so the DataSet keeps its earlier contents.
         Try
             'Get the number of columns
             Dim fieldCount As Integer = MySqlDataReader.FieldCount
@@ -403,12 +405,13 @@ Public Class PPReturn
             Loop
 
             'Clear existing tables
-            Me.DataSet.Clear()
-            ' As in the Oracle overload, Clear keeps earlier tables, so this table is appended
-            ' after any left by a previous call.
+            Me.DataSet.Tables.Clear()
+            ' Earlier tables are removed with their rows, so this table becomes the first and
+            ' only one.
             Me.DataSet.Tables.Add(schemaTable)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
