@@ -43,11 +43,15 @@ Public Class PPParameter : Inherits DBParameter
     End Sub
 
     Public Sub New(ByVal parameterName As String, ByVal value As Object)
-        MyBase.New()
+        Me.New()
+        mvarParameterName = parameterName
+        mvarValue = value
     End Sub
 
     Public Sub New(ByVal parameterName As String, ByVal dbType As SqlDbType)
-        MyBase.New()
+        Me.New()
+        mvarParameterName = parameterName
+        mvarSqlDbType = dbType
 
     End Sub
 
