@@ -164,8 +164,9 @@ Namespace Common.Constants
                             End If
                         Else
                             ' With no line break after the marker, the rest of the text is dropped
-                            ' and Y stays 0, ending the loop.
-                            WorkCommand = Left(WorkCommand, X - 1)
+                            ' when it is a comment, and Y stays 0, ending the loop.
+                            Use_Slash_Delims = IsValidComment(WorkCommand, X, Len(WorkCommand) + 1, "//")
+                            If Use_Slash_Delims Then WorkCommand = Left(WorkCommand, X - 1)
                         End If
                     End If
                 Else
@@ -201,7 +202,8 @@ Namespace Common.Constants
                                 If Start_Pos >= Len(WorkCommand) Then Exit While
                             End If
                         Else
-                            WorkCommand = Left(WorkCommand, X - 1)
+                            Use_Dash_Delims = IsValidComment(WorkCommand, X, Len(WorkCommand) + 1, "--")
+                            If Use_Dash_Delims Then WorkCommand = Left(WorkCommand, X - 1)
                         End If
                     End If
                 Else
