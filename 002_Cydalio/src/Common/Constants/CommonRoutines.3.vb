@@ -218,7 +218,7 @@ Partial Public Class CommonRoutines
         ' Replace works on non-overlapping matches, so it is repeated. With the token ",", ",,,"
         ' becomes ",," and then ",".
         While Position > 0
-            s = Replace(s, TokenToStrip & TokenToStrip, TokenToStrip)
+            s = Replace(s, TokenToStrip & TokenToStrip, TokenToStrip, 1, -1, CompareMethod.Text)
             Position = InStr(1, s, TokenToStrip & TokenToStrip, CompareMethod.Text)
         End While
 
