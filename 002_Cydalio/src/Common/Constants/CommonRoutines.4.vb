@@ -38,7 +38,7 @@ Partial Public Class CommonRoutines
         mdxText = ReplaceIfToken(mdxText, "ON CHAPTERS", "ON AXIS(4)", True)
         ' This rewrites numeric axes such as "ON 3" into the AXIS(n) form for every number from 0
         ' to 127.
-        For index = 0 To 127
+        For index = 127 To 0 Step -1
             mdxText = Replace(mdxText, " ON " & index, " ON AXIS(" & index & ")", 1, -1, CompareMethod.Text)
             ' A numeric axis at the start of a line is pulled back onto the previous line, because
             ' the line break is replaced by a space.
