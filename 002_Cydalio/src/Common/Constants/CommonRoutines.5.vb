@@ -167,37 +167,37 @@ Namespace Common.Constants
                 ' exact-match block below.
                 If Len(ArrLines(Count)) > Len("WITH") Then
                     If UCase(Right(ArrLines(Count), Len("WITH"))) = "WITH" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " with", " WITH" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" with")) & Replace(Right(ArrLines(Count), Len(" with")), " with", " WITH" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("SET") Then
                     If UCase(Right(ArrLines(Count), Len("SET"))) = "SET" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " set ", vbCrLf & " SET" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" set")) & Replace(Right(ArrLines(Count), Len(" set")), " set", vbCrLf & " SET" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("MEMBER") Then
                     If UCase(Right(ArrLines(Count), Len("MEMBER"))) = "MEMBER" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " member ", vbCrLf & " MEMBER" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" member")) & Replace(Right(ArrLines(Count), Len(" member")), " member", vbCrLf & " MEMBER" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("AS") Then
                     If UCase(Right(ArrLines(Count), Len("AS"))) = "AS" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " as", vbCrLf & " AS" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" as")) & Replace(Right(ArrLines(Count), Len(" as")), " as", vbCrLf & " AS" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("CELL CALCULATION") Then
                     If UCase(Right(ArrLines(Count), Len("CELL CALCULATION"))) = "CELL CALCULATION" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " cell calculation ", vbCrLf & " CELL CALCULATION" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" cell calculation")) & Replace(Right(ArrLines(Count), Len(" cell calculation")), " cell calculation", vbCrLf & " CELL CALCULATION" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("FOR") Then
                     If UCase(Right(ArrLines(Count), Len("FOR"))) = "FOR" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " for", vbCrLf & " FOR" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" for")) & Replace(Right(ArrLines(Count), Len(" for")), " for", vbCrLf & " FOR" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
                 If Len(ArrLines(Count)) > Len("CONDITION") Then
                     If UCase(Right(ArrLines(Count), Len("CONDITION"))) = "CONDITION" Then
-                        ArrLines(Count) = Replace(ArrLines(Count), " condition", vbCrLf & " CONDITION" & vbCrLf, 1, -1, CompareMethod.Text)
+                        ArrLines(Count) = Left(ArrLines(Count), Len(ArrLines(Count)) - Len(" condition")) & Replace(Right(ArrLines(Count), Len(" condition")), " condition", vbCrLf & " CONDITION" & vbCrLf, 1, -1, CompareMethod.Text)
                     End If
                 End If
 
@@ -308,9 +308,9 @@ Namespace Common.Constants
                 ' when that one is a lone comma. For example "ON AXIS", "(", "1", ")", "," becomes
                 ' "ON AXIS(1),", which is the form the indent pass below recognises. The absorbed
                 ' lines are left empty, not removed.
-                If UCase(ArrLines(Count)) = "ON AXIS" Then
+                If UCase(ArrLines(Count)) = "ON AXIS" AndAlso Count + 3 <= UBound(ArrLines) Then
                     For MergeCount = 0 To 127
-                        If ArrLines(Count + 4) = "," Then
+                        If Count + 4 <= UBound(ArrLines) AndAlso ArrLines(Count + 4) = "," Then
                             ArrLines(Count) = ArrLines(Count) & ArrLines(Count + 1) & ArrLines(Count + 2) & ArrLines(Count + 3) & ArrLines(Count + 4)
                             ArrLines(Count + 1) = ""
                             ArrLines(Count + 2) = ""
@@ -333,7 +333,7 @@ Namespace Common.Constants
             TabCount = 0
             ' This is the depth state for the indent pass. TabCount is the current level, and
             ' JustOpened and JustClosed record whether the last bracket line was an opener or a
-            ' closer. A clause line clears both flags.
+            ' closer. A clause line clears both flags, and any other line clears JustOpened.
             JustOpened = False
             JustClosed = False
             ArrLines = Split(JoinedStr, vbCrLf)
@@ -442,6 +442,8 @@ Namespace Common.Constants
                         TabCount = 0
                         JustOpened = False
                         JustClosed = False
+                    Else
+                        JustOpened = False
                     End If
 
                     ' More closers than openers would drive the depth below zero, so it is held at
