@@ -19,10 +19,9 @@ Namespace Common.Constants
                 Dim boolInSingleQuotes As Boolean
                 Dim boolValidPosition As Boolean
 
-                ' A StartPosition equal to the length gives False even when the last character
-                ' would match. A StartPosition below 1 makes InStr throw, which also ends in
-                ' False.
-                boolValidPosition = StartPosition < Len(InputString)
+                ' A StartPosition equal to the length still checks the last character. A
+                ' StartPosition below 1 makes InStr throw, which ends in False.
+                boolValidPosition = StartPosition <= Len(InputString)
 
                 If boolValidPosition Then
 
@@ -127,6 +126,7 @@ Namespace Common.Constants
                             ' itself ends in a quote and a line break, and would otherwise be
                             ' taken as the closing quote.
                             intSecondQuotePosition = InStr(intFirstQuotePosition + Len(strDest), strTempString, "'" & vbCrLf)
+                            If intSecondQuotePosition = 0 Then intSecondQuotePosition = Len(strTempString)
                             ' The rest starts at the line break after the closing quote, so that
                             ' break is kept.
                             strPostLiteralText = Mid(strTempString, intSecondQuotePosition + 1)
@@ -165,6 +165,7 @@ Namespace Common.Constants
 
                             strPreLiteralText = Left(strTempString, intFirstQuotePosition - 1)
                             intSecondQuotePosition = InStr(intFirstQuotePosition + Len(strDest), strTempString, """" & vbCrLf)
+                            If intSecondQuotePosition = 0 Then intSecondQuotePosition = Len(strTempString)
                             strPostLiteralText = Mid(strTempString, intSecondQuotePosition + 1)
                             strLiteral = Mid(strTempString, intFirstQuotePosition, intSecondQuotePosition - intFirstQuotePosition + 1)
                             strLiteral = Replace(strLiteral, vbCrLf, "")
@@ -364,7 +365,7 @@ Namespace Common.Constants
                     ' Asc compares character codes, so case always matters here. Characters are
                     ' stripped in the order given: with "ab", "xba" becomes "x" but "xab" becomes
                     ' "xa".
-                    While Asc(Right(strTempString, 1)) = Asc(Mid(MyTokenToStrip, intCounter, 1))
+                    While Len(strTempString) > 0 AndAlso Asc(Right(strTempString, 1)) = Asc(Mid(MyTokenToStrip, intCounter, 1))
 
                         strTempString = Mid(strTempString, 1, Len(strTempString) - 1)
 
