@@ -51,8 +51,8 @@ Namespace Common.Constants
 
                 If MyWithMdx = "" Then Return
 
-                ' Any exception ends the whole parse silently. Entries added before it stay in the
-                ' collection, and the caller gets no error.
+                ' Any exception ends the whole parse and is passed on to the caller. Entries added
+                ' before it stay in the collection.
                 Try
 
                     MyWith = MyWithMdx
@@ -108,9 +108,13 @@ Namespace Common.Constants
                                             ' the last ] takes one extra leading character, which
                                             ' Trim removes. With the caption above, Mid(caption,
                                             ' 6, 20) gives " [Measures].[Margin]", so the name is
-                                            ' "[Measures].[Margin]". A caption without [ makes Mid
-                                            ' throw, which ends the parse through the Catch.
-                                            MyMemberName = Mid(MyCaption, InStr(MyCaption, "[") - 1, InStrRev(MyCaption, "]") + 2 - InStr(MyCaption, "["))
+                                            ' "[Measures].[Margin]". A caption without [ takes the
+                                            ' name as the text between MEMBER and AS.
+                                            If InStr(MyCaption, "[") > 0 Then
+                                                MyMemberName = Mid(MyCaption, InStr(MyCaption, "[") - 1, InStrRev(MyCaption, "]") + 2 - InStr(MyCaption, "["))
+                                            Else
+                                                MyMemberName = MyChars(k).Substring(Len("MEMBER"), FindMDXTokenPosition(MyChars(k), "AS", 0, True, False) - (Len("MEMBER") + 1))
+                                            End If
 
                                             ' String.Contains is case-sensitive, so only the exact
                                             ' spelling [Measures] gives a measure. Everything else
@@ -166,7 +170,11 @@ Namespace Common.Constants
                                         If MyCaption <> "" Then
 
                                             Dim MySetName As String = String.Empty
-                                            MySetName = Mid(MyCaption, InStr(MyCaption, "[") - 1, InStrRev(MyCaption, "]") + 2 - InStr(MyCaption, "["))
+                                            If InStr(MyCaption, "[") > 0 Then
+                                                MySetName = Mid(MyCaption, InStr(MyCaption, "[") - 1, InStrRev(MyCaption, "]") + 2 - InStr(MyCaption, "["))
+                                            Else
+                                                MySetName = MyChars(k).Substring(Len("SET"), FindMDXTokenPosition(MyChars(k), "AS", 0, True, False) - (Len("SET") + 1))
+                                            End If
 
                                             MyWithMember = New PivotWithMember
                                             MyWithMember.Type = PivotWithMemberType.Set
@@ -213,6 +221,7 @@ Namespace Common.Constants
                     End If
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             ElseIf MyServerType > 0 Then
@@ -310,11 +319,11 @@ Namespace Common.Constants
                                             Case InStr(UCase(MyChars(k)), "CASE", CompareMethod.Text) > 0
 
                                                 Dim MyUpperToken As String = UCase(MyChars(k))
-                                                ' The caption, and so Name and Caption, come from
-                                                ' the upper-cased text, so names from this branch
-                                                ' are in upper case. The CASE test is a plain
+                                                ' The caption, and so Name and Caption, keep the
+                                                ' original case; only the CASE position comes from
+                                                ' the upper-cased text. The CASE test is a plain
                                                 ' substring match anywhere in the piece.
-                                                MyCaption = MyUpperToken.Substring(1, InStr(MyUpperToken, "CASE", CompareMethod.Text))
+                                                MyCaption = MyChars(k).Substring(1, InStr(MyUpperToken, "CASE", CompareMethod.Text))
 
                                                 If MyCaption <> "" Then
 
@@ -408,10 +417,11 @@ Namespace Common.Constants
                                     ElseIf InStr(MyChars(k), "SET", CompareMethod.Text) = 1 Then 'Set
 
                                         MyCaption = String.Empty
+                                        Dim MySetAsPosition As Integer = FindMDXTokenPosition(MyChars(k), "AS", 0, True, False)
 
                                         Select Case True
 
-                                            Case InStr(MyChars(k), "[", CompareMethod.Text) > 0
+                                            Case InStr(MyChars(k), "[", CompareMethod.Text) > 0 AndAlso (MySetAsPosition <= 0 OrElse InStr(MyChars(k), "[", CompareMethod.Text) < MySetAsPosition)
 
                                                 ' The caption runs through the first ] plus one
                                                 ' character, so the set name stops at the first
@@ -434,6 +444,17 @@ Namespace Common.Constants
                                                     MyWithMembers.Add(MyWithMember, True)
 
                                                 End If
+
+                                            Case MySetAsPosition > Len("SET") + 1
+
+                                                ' An unbracketed set name is the text between SET and AS.
+                                                Dim MyPlainSetName As String = MyChars(k).Substring(Len("SET"), MySetAsPosition - (Len("SET") + 1))
+
+                                                MyWithMember = New PivotWithMember
+                                                MyWithMember.Type = PivotWithMemberType.Set
+                                                MyWithMember.Name = Trim(MyPlainSetName)
+                                                MyWithMember.Expression = Trim(MyChars(k))
+                                                MyWithMembers.Add(MyWithMember, True)
 
                                             Case InStr(MyChars(k), "'", CompareMethod.Text) > 0
 
@@ -486,6 +507,7 @@ Namespace Common.Constants
                     End If
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
             End If
