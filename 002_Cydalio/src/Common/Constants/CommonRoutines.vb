@@ -166,9 +166,9 @@ Partial Public Class CommonRoutines
         Dim LoopPosition As Integer
         Try
             LoopPosition = 0
-            ' Null or empty input gives a zero length, so the loop is skipped and zero is
+            ' Null or empty input gives a zero length, so no match is found and zero is
             ' returned.
-            Do While LoopPosition < Len(StringToSearch) - Len(TokenToFind)
+            Do While LoopPosition <= Len(StringToSearch) - Len(TokenToFind)
 
                 ' Text comparison makes the match case-insensitive. Each candidate is then judged
                 ' on the text before it, always counted from the start of the string, so
