@@ -204,6 +204,7 @@ Namespace Connectors.Olap
                     ' The whole pipe-delimited text goes to OptimizeMdxCommand as one string.
                     ss = CommonRoutines.OptimizeMdxCommand(ss)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Return ss
             End Get
@@ -217,7 +218,7 @@ Namespace Connectors.Olap
                 Dim i As Integer
                 Dim DMem As String = ""
                 Try
-                    For i = 0 To Me.CellMeasures.Count - 1
+                    For i = 0 To If(Me.CellMeasures Is Nothing, 0, Me.CellMeasures.Count) - 1
                         If DMem <> "" Then
                             DMem = DMem & ","
                         End If
