@@ -128,8 +128,7 @@ Public Class Action
     End Property
     ''' <summary>
     ''' Pieces are joined with "|" before the whole string goes to OptimizeMdxCommand. A limit of
-    ''' zero or less adds no MAXROWS clause. Any exception is swallowed, and the string built up to
-    ''' that point is returned.
+    ''' zero or less adds no MAXROWS clause. Any exception is passed on to the caller.
     ''' </summary>
     Default Public ReadOnly Property DrillthroughCommand(ByVal MyMaxcount As Integer) As String
         Get
@@ -205,6 +204,7 @@ Public Class Action
 
                 MyCommand = CommonRoutines.OptimizeMdxCommand(MyCommand)
             Catch ex As Exception
+                Throw
             End Try
             Return MyCommand
         End Get
