@@ -800,9 +800,9 @@ Partial Public Class ParserFunction
                     ' written.
                     Select Case FunctionParameters.Count - 1
                         Case 0
-                            ReturnString = ReturnString & ", " & FunctionParameters(0).ValueExpression & "|"
+                            ReturnString = ReturnString & ", " & If(String.IsNullOrEmpty(FunctionParameters(0).ValueExpression), "BASC", FunctionParameters(0).ValueExpression) & "|"
                         Case 1
-                            ReturnString = ReturnString & ", " & FunctionParameters(1).ValueExpression & "|"
+                            ReturnString = ReturnString & ", " & If(String.IsNullOrEmpty(FunctionParameters(1).ValueExpression), "BASC", FunctionParameters(1).ValueExpression) & "|"
                     End Select
                 End If
 

@@ -573,7 +573,7 @@ Partial Public Class ParserHierarchy
                 ' tuple "[Measures].[Sales]" yields "10, [Measures].[Sales]". Head and Tail emit
                 ' the count only.
                 If MyParserFunction.FunctionParameters(0).ValueExpression = "" Then
-                    myResult &= CStr(MyParserFunction.FunctionParameters(0).ValueNumeric)
+                    myResult &= MyParserFunction.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Else
                     myResult &= MyParserFunction.FunctionParameters(0).ValueExpression
                 End If
@@ -587,7 +587,7 @@ Partial Public Class ParserHierarchy
 
             If myMore Then
                 If MyParserFunction.FunctionParameters(0).ValueExpression = "" Then
-                    myResult &= CStr(MyParserFunction.FunctionParameters(0).ValueNumeric)
+                    myResult &= MyParserFunction.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
                 Else
                     myResult &= MyParserFunction.FunctionParameters(0).ValueExpression
                 End If
@@ -661,7 +661,7 @@ Partial Public Class ParserHierarchy
                     End Select
 
                     If MyParserFunction.FunctionParameters(0).ValueExpression = "" Then
-                        myResult &= CStr(MyParserFunction.FunctionParameters(0).ValueNumeric)
+                        myResult &= MyParserFunction.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Else
                         myResult &= MyParserFunction.FunctionParameters(0).ValueExpression
                     End If

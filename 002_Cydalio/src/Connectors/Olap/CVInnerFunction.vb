@@ -136,6 +136,7 @@ Public Class CVInnerFunction
         MyArray(2) = "("
         MyArray(3) = MyName
         MyArray(4) = Me.GetFunctionTemplate()
+        If MyArray(4) <> "" AndAlso Not MyArray(4).StartsWith(",", StringComparison.Ordinal) Then MyArray(4) = ", " & MyArray(4)
         MyArray(5) = ")"
       End If
       MyText = String.Concat(MyArray)
@@ -235,7 +236,7 @@ Public Class CVInnerFunction
         MyCalculatedMember = Nothing
         MyCalculatedMember = MyCube.LocalCalculatedMemberFromUniqueName(MyList(I))
         If MyCalculatedMember IsNot Nothing Then
-          If mvarWithExpression <> "" Then mvarWithExpression = mvarWithExpression & "|"
+          If mvarWithExpression <> "" AndAlso Not mvarWithExpression.EndsWith("|") Then mvarWithExpression = mvarWithExpression & "|"
           mvarWithExpression = mvarWithExpression & MyCalculatedMember.WithMemberExpression(Nothing, "", "", PivotAxisIndex.AxisIndexUndefined)
         End If
         I = I + 1
@@ -267,7 +268,7 @@ Public Class CVInnerFunction
     MyMdx = ""
     MyParameter = Nothing
     ' Only parameter 0 drives the measure lookup. Other parameters are ignored here.
-    MyIsNotEmpty = Me.FunctionParameters.Count > 0
+    MyIsNotEmpty = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
     If MyIsNotEmpty Then MyParameter = Me.FunctionParameters(0)
     MyIsNotEmpty = MyParameter IsNot Nothing AndAlso MyParameter.Expression IsNot Nothing
     If MyIsNotEmpty Then
@@ -433,9 +434,8 @@ Public Class CVInnerFunction
         If MyFlag Then
           MyResult = MyResult & ",|"
           If Me.FunctionParameters(0).ValueExpression = "" Then
-            ' CStr formats the Double with the current culture, so a fractional count can come out
-            ' with a comma as the decimal separator.
-            MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric)
+            ' The invariant culture keeps a point as the decimal separator, as MDX needs.
+            MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
           Else
             MyResult = MyResult & Me.FunctionParameters(0).ValueExpression
           End If
@@ -453,7 +453,7 @@ Public Class CVInnerFunction
         If MyFlag Then
           MyResult = MyResult & ",|"
           If Me.FunctionParameters(0).ValueExpression = "" Then
-            MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric)
+            MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
           Else
             MyResult = MyResult & Me.FunctionParameters(0).ValueExpression
           End If
@@ -469,9 +469,9 @@ Public Class CVInnerFunction
           I = Me.FunctionParameters.Count - 1
           Select Case I
             Case 0
-              MyResult = MyResult & ", " & Me.FunctionParameters(0).ValueExpression & "|"
+              MyResult = MyResult & ", " & If(String.IsNullOrEmpty(Me.FunctionParameters(0).ValueExpression), "BASC", Me.FunctionParameters(0).ValueExpression) & "|"
             Case 1
-              MyResult = MyResult & ", " & Me.FunctionParameters(1).ValueExpression & "|"
+              MyResult = MyResult & ", " & If(String.IsNullOrEmpty(Me.FunctionParameters(1).ValueExpression), "BASC", Me.FunctionParameters(1).ValueExpression) & "|"
           End Select
         End If
       Case "Filter", "Remove"
@@ -508,7 +508,7 @@ Public Class CVInnerFunction
           If MyBoolean Then
             MyResult = MyResult & "|"
             If Me.FunctionParameters(0).ValueExpression = "" Then
-              MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric) & "|"
+              MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture) & "|"
             Else
               MyResult = MyResult & Me.FunctionParameters(0).ValueExpression & "|"
             End If
@@ -538,7 +538,7 @@ Public Class CVInnerFunction
         MyBoolean = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
         If MyBoolean Then
           If Me.FunctionParameters(0).ValueExpression = "" Then
-            MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric)
+            MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
           Else
             MyResult = MyResult & Me.FunctionParameters(0).ValueExpression
           End If
@@ -555,7 +555,7 @@ Public Class CVInnerFunction
         MyBoolean = Me.FunctionParameters IsNot Nothing AndAlso Me.FunctionParameters.Count > 0
         If MyBoolean Then
           If Me.FunctionParameters(0).ValueExpression = "" Then
-            MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric)
+            MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
           Else
             MyResult = MyResult & Me.FunctionParameters(0).ValueExpression
           End If
@@ -635,7 +635,7 @@ Public Class CVInnerFunction
                 MyResult = MyResult & " <> "
             End Select
             If Me.FunctionParameters(0).ValueExpression = "" Then
-              MyResult = MyResult & CStr(Me.FunctionParameters(0).ValueNumeric)
+              MyResult = MyResult & Me.FunctionParameters(0).ValueNumeric.ToString(System.Globalization.CultureInfo.InvariantCulture)
             Else
               MyResult = MyResult & Me.FunctionParameters(0).ValueExpression
             End If
