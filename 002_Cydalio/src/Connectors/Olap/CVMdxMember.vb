@@ -86,7 +86,11 @@ Namespace Connectors.Olap
                     myfilterrow = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
                     mymorethan500 = myexpression.Length > 500
                     If mymorethan500 Then
-                        myfilterrow = Replace(myfilterrow, "@Expression", myexpression.Substring(0, Math.Min(500, myexpression.Length)) & "...")
+                        ' A "<br/>" that the cut would split is left out whole.
+                        Dim mycut As Integer = Math.Min(500, myexpression.Length)
+                        Dim mytagstart As Integer = myexpression.IndexOf("<br/>", Math.Max(0, mycut - 4), StringComparison.Ordinal)
+                        If mytagstart >= 0 AndAlso mytagstart < mycut Then mycut = mytagstart
+                        myfilterrow = Replace(myfilterrow, "@Expression", myexpression.Substring(0, mycut) & "...")
                     Else
                         myfilterrow = Replace(myfilterrow, "@Expression", myexpression)
                     End If
