@@ -312,7 +312,7 @@ Partial Public Class CVMember
 
                 ' A child that produced nothing does not replace the base, so the next child
                 ' builds on the last non-empty expression. If the last child produces nothing, the
-                ' method returns an empty string.
+                ' method returns that expression.
                 If Not String.IsNullOrEmpty(strExpression) Then
                     strBaseExpression = strExpression
                 End If
@@ -383,8 +383,8 @@ Partial Public Class CVMember
 
                         strParts(0) = strExpression
                         strParts(1) = "LastPeriods("
-                        ' The period count comes from this member, not from the child.
-                        strParts(2) = Me.Periods.ToString()
+                        ' The period count comes from the child.
+                        strParts(2) = objChild.Periods.ToString()
                         strParts(3) = ","
                         strParts(4) = strHierarchyName
                         strParts(5) = ".CurrentMember)"
@@ -463,6 +463,10 @@ Partial Public Class CVMember
                 End Select
 
             Next
+
+            If String.IsNullOrEmpty(strExpression) Then
+                strExpression = strBaseExpression
+            End If
 
         End If
 

@@ -270,10 +270,9 @@ Partial Public Class CVMember
                         strCurrentMember = strCurrentMember & "Generate (|"
                         strCurrentMember = strCurrentMember & "{" & strPreviousSet & "},|"
                         strCurrentMember = strCurrentMember & "{" & strParentDimensionUN & ".CurrentMember,|"
-                        ' The period count comes from this selection's PeriodsCount, not from the
-                        ' child's. Every member of the previous set is expanded to that many
-                        ' periods ending at itself.
-                        strCurrentMember = strCurrentMember & "LastPeriods(" & Me.PeriodsCount.ToString() & "," & strParentDimensionUN & ".CurrentMember)"
+                        ' The period count comes from the child's PeriodsCount. Every member of
+                        ' the previous set is expanded to that many periods ending at itself.
+                        strCurrentMember = strCurrentMember & "LastPeriods(" & objCVMember.PeriodsCount.ToString() & "," & strParentDimensionUN & ".CurrentMember)"
                         strCurrentMember = strCurrentMember & "}|"
                         strCurrentMember = strCurrentMember & ")"
 
@@ -379,6 +378,10 @@ Partial Public Class CVMember
                 End Select
 
             Next
+
+            If String.IsNullOrEmpty(strCurrentMember) Then
+                strCurrentMember = strPreviousSet
+            End If
 
         End If
 
