@@ -181,10 +181,10 @@ Partial Public Class CVMember
                     Case MemberOption.LastPeriods
                         'Add the distance value between brackets
                         'And check if the distance was above or below the member
-                        If Me.Distance < 0 Then
-                            myResult &= ", LastPeriods (" & (Me.Distance * -1).ToString & " After)"
+                        If myTempChildren.Distance < 0 Then
+                            myResult &= ", LastPeriods (" & (myTempChildren.Distance * -1).ToString & " After)"
                         Else
-                            myResult &= ", LastPeriods (" & Me.Distance.ToString & " Before)"
+                            myResult &= ", LastPeriods (" & myTempChildren.Distance.ToString & " Before)"
                         End If
                     Case MemberOption.LastSibling
                         myResult &= " , .LastSibling"
