@@ -34,10 +34,13 @@ Namespace Connectors.Olap
                 expression = Replace(expression, ",", ",<br/>")
                 row = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
                 ' The 500 limit counts the added "<br/>" text, so each comma uses six characters;
-                ' a 620-character result keeps its first 500 plus "...", 503 in all.
+                ' a 620-character result keeps at most its first 500 plus "...", without splitting a "<br/>".
                 isLong = expression.Length > 500
                 If isLong Then
-                    row = Replace(row, "@Expression", expression.Substring(0, Math.Min(500, expression.Length)) & "...")
+                    Dim cut As Integer = Math.Min(500, expression.Length)
+                    Dim tagStart As Integer = expression.IndexOf("<br/>", Math.Max(0, cut - 4), StringComparison.Ordinal)
+                    If tagStart >= 0 AndAlso tagStart < cut Then cut = tagStart
+                    row = Replace(row, "@Expression", expression.Substring(0, cut) & "...")
                 Else
                     row = Replace(row, "@Expression", expression)
                 End If

@@ -1210,13 +1210,17 @@ Namespace Connectors.Olap
                             myS = myS & myRow
                             myExpression = CommonRoutines.OptimizeMdxCommand(Me.UniqueName)
                             ' Here commas become ',<br/>' before the length check, so the inserted
-                            ' tags count toward the 500-character limit and can be cut by it.
+                            ' tags count toward the 500-character limit; a tag the cut would split
+                            ' is left out whole.
                             myExpression = Replace(myExpression, ",", ",<br/>")
                             myRow = myTemplate
                             myRow = Replace(myRow, "@PropertyName", "Expression")
                             myCheck = (myExpression.Length > 500)
                             If myCheck = True Then
-                                myRow = Replace(myRow, "@PropertyValue", myExpression.Substring(0, Math.Min(500, myExpression.Length)) & "...")
+                                Dim myCut As Integer = Math.Min(500, myExpression.Length)
+                                Dim myTagStart As Integer = myExpression.IndexOf("<br/>", Math.Max(0, myCut - 4), StringComparison.Ordinal)
+                                If myTagStart >= 0 AndAlso myTagStart < myCut Then myCut = myTagStart
+                                myRow = Replace(myRow, "@PropertyValue", myExpression.Substring(0, myCut) & "...")
                             Else
                                 myRow = Replace(myRow, "@PropertyValue", myExpression)
                             End If

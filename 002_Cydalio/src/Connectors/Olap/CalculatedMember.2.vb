@@ -401,9 +401,13 @@ Partial Public Class CalculatedMember
 			MyStatement = Replace(MyStatement, ",", ",<br/>")
 
 			ttTip = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
-			' The 500-character limit counts the inserted <br/> markup as well.
+			' The 500-character limit counts the inserted <br/> markup as well; a <br/> that the cut
+			' would split is left out whole.
 			If MyStatement.Length > 500 Then
-				ttTip = Replace(ttTip, "@Expression", MyStatement.Substring(0, Math.Min(500, MyStatement.Length)) & "...")
+				Dim MyCut As Integer = Math.Min(500, MyStatement.Length)
+				Dim MyTagStart As Integer = MyStatement.IndexOf("<br/>", Math.Max(0, MyCut - 4), StringComparison.Ordinal)
+				If MyTagStart >= 0 AndAlso MyTagStart < MyCut Then MyCut = MyTagStart
+				ttTip = Replace(ttTip, "@Expression", MyStatement.Substring(0, MyCut) & "...")
 			Else
 				ttTip = Replace(ttTip, "@Expression", MyStatement)
 			End If

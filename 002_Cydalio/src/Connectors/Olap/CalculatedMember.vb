@@ -629,10 +629,13 @@ Namespace Connectors.Olap
                     ExpressionText = Replace(ExpressionText, ",", ",<br/>")
                     RawStructureToReturn = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
                     ' The 500-character limit counts the text after the "<br/>" markup has been
-                    ' inserted. For example, 620 characters become the first 500 followed by
-                    ' "...".
+                    ' inserted. For example, 620 characters become at most the first 500 followed
+                    ' by "...", without splitting a "<br/>".
                     If ExpressionText.Length > 500 Then
-                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.Substring(0, System.Math.Min(500, ExpressionText.Length)) & "...")
+                        Dim CutLength As Integer = System.Math.Min(500, ExpressionText.Length)
+                        Dim TagStart As Integer = ExpressionText.IndexOf("<br/>", System.Math.Max(0, CutLength - 4), StringComparison.Ordinal)
+                        If TagStart >= 0 AndAlso TagStart < CutLength Then CutLength = TagStart
+                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.Substring(0, CutLength) & "...")
                     Else
                         RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText)
                     End If

@@ -164,10 +164,13 @@ Public Class CalculatedSet
             s1 = Replace(s1, ",", ",<br/>")
 
             ss = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
-            ' Only the first 500 characters are shown, with "..." appended. The count includes the
-            ' inserted "<br/>" markup.
+            ' At most the first 500 characters are shown, with "..." appended. The count includes
+            ' the inserted "<br/>" markup, and a "<br/>" that the cut would split is left out whole.
             If s1.Length > 500 Then
-                ss = Replace(ss, "@Expression", s1.Substring(0, Math.Min(500, s1.Length)) & "...")
+                Dim cut As Integer = Math.Min(500, s1.Length)
+                Dim tagStart As Integer = s1.IndexOf("<br/>", Math.Max(0, cut - 4), StringComparison.Ordinal)
+                If tagStart >= 0 AndAlso tagStart < cut Then cut = tagStart
+                ss = Replace(ss, "@Expression", s1.Substring(0, cut) & "...")
             Else
                 ss = Replace(ss, "@Expression", s1)
             End If

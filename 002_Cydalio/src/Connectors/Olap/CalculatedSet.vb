@@ -272,10 +272,13 @@ Public Class CalculatedSet
 
             myToolTip = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
             ' The 500-character limit is measured after the <br/> tags are inserted, so the tags
-            ' count toward it.
+            ' count toward it; a tag that the cut would split is left out whole.
             isLong = myExpression.Length > 500
             If isLong = True Then
-                myToolTip = Replace(myToolTip, "@Expression", myExpression.Substring(0, Math.Min(500, myExpression.Length)) & "...")
+                Dim myCut As Integer = Math.Min(500, myExpression.Length)
+                Dim myTagStart As Integer = myExpression.IndexOf("<br/>", Math.Max(0, myCut - 4), StringComparison.Ordinal)
+                If myTagStart >= 0 AndAlso myTagStart < myCut Then myCut = myTagStart
+                myToolTip = Replace(myToolTip, "@Expression", myExpression.Substring(0, myCut) & "...")
             Else
                 myToolTip = Replace(myToolTip, "@Expression", myExpression)
             End If

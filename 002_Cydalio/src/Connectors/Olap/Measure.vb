@@ -438,14 +438,17 @@ Namespace Connectors.Olap
                 mStrFields = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
 
                 ' The 500-character limit counts the inserted "<br/>" tags, so an expression with
-                ' many commas shows fewer of its own characters. A longer text is cut to 500 and
-                ' ends with "...".
+                ' many commas shows fewer of its own characters. A longer text is cut to at most
+                ' 500, without splitting a "<br/>", and ends with "...".
                 fSuccess = (mStrExpression.Length > 500)
                 If Not fSuccess Then
                     mStrFields = Replace(mStrFields, "@Expression", mStrExpression)
                 Else
                     '--- Add 500 characters due to OLAP browsers may not display more than that the full expression and causing unwanted blank
-                    mStrFields = Replace(mStrFields, "@Expression", mStrExpression.Substring(0, Math.Min(500, mStrExpression.Length)) & "...")
+                    Dim mIntCut As Integer = Math.Min(500, mStrExpression.Length)
+                    Dim mIntTag As Integer = mStrExpression.IndexOf("<br/>", Math.Max(0, mIntCut - 4), StringComparison.Ordinal)
+                    If mIntTag >= 0 AndAlso mIntTag < mIntCut Then mIntCut = mIntTag
+                    mStrFields = Replace(mStrFields, "@Expression", mStrExpression.Substring(0, mIntCut) & "...")
                 End If
 
                 oToolTip = oToolTip & mStrFields
