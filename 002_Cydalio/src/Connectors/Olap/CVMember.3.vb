@@ -96,16 +96,15 @@ Namespace Connectors.Olap
             End If
 
             If Me.Parent IsNot Nothing Then
-                ' Only runs with a parent. The chain is seeded with the MdxSet of the first entry
-                ' returned by GetParents.
+                ' Only runs with a parent. The chain is seeded with the MdxSet of the last entry
+                ' returned by GetParents, the topmost parent.
                 arrayParents = GetParents()
                 If arrayParents IsNot Nothing AndAlso arrayParents.Count > 0 Then
-                    temp_mdx = arrayParents(0).MdxSet
+                    temp_mdx = arrayParents(arrayParents.Count - 1).MdxSet
 
                     If arrayParents.Count > 1 Then
                         ' Options are applied from index Count-2 down to 0, and each pass wraps
-                        ' the previous result. The entry at Count-1 contributes only when it is
-                        ' also entry 0.
+                        ' the previous result.
                         For i = arrayParents.Count - 2 To 0 Step -1
                             th = arrayParents(i)
                             parentMdx = temp_mdx
@@ -325,7 +324,7 @@ Namespace Connectors.Olap
                             Case MemberOption.Filter
                                 If Me.SearchConditions IsNot Nothing Then
                                     whereMdx = ""
-                                    whereMdx = Me.SearchConditions.Apply(temp_mdx)
+                                    whereMdx = Me.SearchConditions.Apply(firstItem)
                                     If whereMdx <> "" Then
                                         temp_mdx = whereMdx
                                     End If

@@ -65,9 +65,9 @@ Namespace Connectors.Olap
                 myAllMembers = Me.GetParents()
 
                 If myAllMembers IsNot Nothing AndAlso myAllMembers.Count > 0 Then
-                    ' Item 0's UniqueName seeds the chain. The loop below then visits items from
-                    ' Count-2 down to 0, so the last item in the list never adds a step.
-                    myFinalValue = myAllMembers(0).UniqueName
+                    ' The last item's UniqueName seeds the chain. The loop below then visits items
+                    ' from Count-2 down to 0, so each remaining item adds one step.
+                    myFinalValue = myAllMembers(myAllMembers.Count - 1).UniqueName
 
                     If myAllMembers.Count > 1 Then
                         ' Order matters: each pass wraps the result of the previous one. An option
@@ -268,7 +268,7 @@ Namespace Connectors.Olap
                             Case MemberOption.Buildin
                                 If Me.Expression IsNot Nothing Then
                                     myValue = ""
-                                    myValue = Me.Expression.GetUniqueName(myFinalValue)
+                                    myValue = Me.Expression.GetUniqueName(CBeforeAllMembersValue)
                                     If myValue <> "" Then
                                         myFinalValue = myValue
                                     End If

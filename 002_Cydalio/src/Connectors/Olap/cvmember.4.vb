@@ -97,13 +97,13 @@ Partial Public Class CVMember
             If lContinue Then
                 ' This is the seed. With a single entry the loop below is skipped, and this text
                 ' is wrapped only by this member's own option.
-                sTemp = aParents(0).ListMemberNames
+                sTemp = aParents(aParents.Count - 1).ListMemberNames
 
                 lContinue = aParents.Count > 1
                 If lContinue Then
                     ' Entries are applied from index Count-2 down to 0, each wrapping the text
                     ' built so far, so the entry at index 0 ends up outermost. For example, three
-                    ' entries give the seed from entry 0, then the options of entry 1 and entry 0.
+                    ' entries give the seed from entry 2, then the options of entry 1 and entry 0.
                     For index = aParents.Count - 2 To 0 Step -1
                         parentMember = aParents(index)
                         currentmember = sTemp
@@ -360,7 +360,7 @@ Partial Public Class CVMember
                             lContinue = Not Me.SearchConditions Is Nothing
                             If lContinue Then
                                 currentmemberchildren = ""
-                                currentmemberchildren = Me.SearchConditions.ApplyTo(sTemp)
+                                currentmemberchildren = Me.SearchConditions.ApplyTo(sParentMember)
                                 lContinue = currentmemberchildren <> ""
                                 If lContinue Then
                                     sTemp = currentmemberchildren
