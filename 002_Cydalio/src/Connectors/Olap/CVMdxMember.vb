@@ -58,7 +58,7 @@ Namespace Connectors.Olap
             End Set
         End Property
 
-        Public ReadOnly Property ObjectType As ObjectTypeEnum
+        Public Overrides ReadOnly Property ObjectType As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.CVMdxMember
             End Get

@@ -195,7 +195,7 @@ Partial Public Class CVMember
 
     End Sub
 
-  Public ReadOnly Property ObjectType() As ObjectTypeEnum
+  Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
     Get
       Return ObjectTypeEnum.CVMember
     End Get

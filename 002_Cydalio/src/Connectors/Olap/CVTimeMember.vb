@@ -1249,7 +1249,7 @@ Namespace Connectors.Olap
             End Get
         End Property
 
-        Public ReadOnly Property ObjectType() As ObjectTypeEnum
+        Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.CVTimeMember
             End Get

@@ -43,7 +43,7 @@ Namespace Connectors.Olap
             Me.UniqueName = MyUniqueName
         End Sub
 
-        Public ReadOnly Property ObjectType() As ObjectTypeEnum
+        Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.Dimension
             End Get

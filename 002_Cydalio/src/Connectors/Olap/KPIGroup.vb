@@ -25,7 +25,7 @@ Public Class KPIGroup
 	Private mvarKPIs As KPIs
 
 
-	Public ReadOnly Property ObjectType() As ObjectTypeEnum
+	Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
 		Get
 			Return ObjectTypeEnum.KPIGroup
 		End Get

@@ -36,7 +36,7 @@ Namespace Connectors.Olap
                 Return mvarMeasureGroup
             End Get
         End Property
-        Public ReadOnly Property ObjectType() As ObjectTypeEnum
+        Public Overrides ReadOnly Property ObjectType() As ObjectTypeEnum
             Get
                 Return ObjectTypeEnum.Measure
             End Get
