@@ -259,12 +259,12 @@ Namespace Connectors.Olap
                     myResult = Me.UniqueName
                     Return myResult
                 End If
-                myIsValid = ((mvarPeriodsToDates.Count <= 0) AndAlso (mvarParallelPeriods.Count <= 0))
+                myIsValid = (((mvarPeriodsToDates Is Nothing) OrElse (mvarPeriodsToDates.Count <= 0)) AndAlso ((mvarParallelPeriods Is Nothing) OrElse (mvarParallelPeriods.Count <= 0)))
                 If myIsValid = True Then
                     myResult = Me.UniqueName
                     Return myResult
                 End If
-                myIsValid = (mvarPeriodsToDates.Count = 0)
+                myIsValid = ((mvarPeriodsToDates Is Nothing) OrElse (mvarPeriodsToDates.Count = 0))
                 If myIsValid = True Then
                     myResult = Me.GetParallelPeriodsMdx(MyIncludeMemberMdx, MyArrangeParallePeriods)
                     Return myResult
@@ -274,7 +274,7 @@ Namespace Connectors.Olap
                 ' holds the option of the last entry processed. When the entries are arranged
                 ' first, that is the entry with the smallest lag.
                 mvarCPOption = ParallelPeriodOption.PP_Single
-                myIsValid = ((mvarPeriodsToDates.Count > 0) AndAlso (mvarParallelPeriods.Count > 0))
+                myIsValid = ((mvarPeriodsToDates.Count > 0) AndAlso (mvarParallelPeriods IsNot Nothing) AndAlso (mvarParallelPeriods.Count > 0))
                 If myIsValid = True Then
                     For Each myPTD In mvarPeriodsToDates
                         myCheck = (myS <> "")
