@@ -50,7 +50,9 @@ Partial Public Class CalculatedMember
 		Get
 			' This is an exact type match, so a subclass of Member or Level falls through to
 			' Nothing.
-			If mvarParent.GetType Is GetType(Member) Then
+			If mvarParent Is Nothing Then
+				Return Nothing
+			ElseIf mvarParent.GetType Is GetType(Member) Then
 				Return CType(mvarParent, Member).Cube
 			ElseIf mvarParent.GetType Is GetType(Level) Then
 				Return CType(mvarParent, Level).Cube
@@ -62,7 +64,9 @@ Partial Public Class CalculatedMember
 
 	Public Overloads ReadOnly Property Database() As Database
 		Get
-			If mvarParent.GetType Is GetType(Member) Then
+			If mvarParent Is Nothing Then
+				Return Nothing
+			ElseIf mvarParent.GetType Is GetType(Member) Then
 				Return CType(mvarParent, Member).Database
 			ElseIf mvarParent.GetType Is GetType(Level) Then
 				Return CType(mvarParent, Level).Database
@@ -74,7 +78,9 @@ Partial Public Class CalculatedMember
 
 	Public Overloads ReadOnly Property Dimension() As Dimension
 		Get
-			If mvarParent.GetType Is GetType(Member) Then
+			If mvarParent Is Nothing Then
+				Return Nothing
+			ElseIf mvarParent.GetType Is GetType(Member) Then
 				Return CType(mvarParent, Member).Hierarchy.Dimension
 			ElseIf mvarParent.GetType Is GetType(Level) Then
 				Return CType(mvarParent, Level).Hierarchy.Dimension
@@ -397,7 +403,7 @@ Partial Public Class CalculatedMember
 			' left.
 			MyStatement = Replace(MyStatement, vbCrLf, "<br/>")
 			MyStatement = Replace(MyStatement, vbCr, "<br/>")
-			MyStatement = Replace(MyStatement, vbNewLine, "<br/>")
+			MyStatement = Replace(MyStatement, vbLf, "<br/>")
 			MyStatement = Replace(MyStatement, ",", ",<br/>")
 
 			ttTip = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
