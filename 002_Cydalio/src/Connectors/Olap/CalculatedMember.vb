@@ -30,9 +30,11 @@ Namespace Connectors.Olap
         Public Function Clone(ByRef MyParentMember As Member) As CalculatedMember
             Dim MyCalculatedMember As CalculatedMember
             Dim MyNewCalculatedMember As CalculatedMember
-            ' The copy is attached to the given parent. Only Expression, FormatString, SolveOrder
-            ' and Visible are copied, so Type and Expression2 stay as the constructor leaves them.
+            ' The copy is attached to the given parent. Type, Expression, Expression2, FormatString,
+            ' SolveOrder and Visible are copied.
             MyNewCalculatedMember = New CalculatedMember(MyParentMember)
+            MyNewCalculatedMember.Type = Me.Type
+            MyNewCalculatedMember.Expression2 = Me.Expression2
             MyNewCalculatedMember.Expression = Me.Expression
             MyNewCalculatedMember.FormatString = Me.FormatString
             MyNewCalculatedMember.SolveOrder = Me.SolveOrder
@@ -46,6 +48,8 @@ Namespace Connectors.Olap
             Dim MyNewCalculatedMember As CalculatedMember
             ' Same copying as the Member overload, except that the copy hangs under a Level.
             MyNewCalculatedMember = New CalculatedMember(MyParentMember)
+            MyNewCalculatedMember.Type = Me.Type
+            MyNewCalculatedMember.Expression2 = Me.Expression2
             MyNewCalculatedMember.Expression = Me.Expression
             MyNewCalculatedMember.FormatString = Me.FormatString
             MyNewCalculatedMember.SolveOrder = Me.SolveOrder
@@ -96,6 +100,7 @@ Namespace Connectors.Olap
         Public ReadOnly Property Cube() As Cube Implements ICalculatedMember.Cube
             Get
                 Dim MyCube As Cube
+                If mvarParent Is Nothing Then Return Nothing
                 Select Case True
                     ' This is an exact type match, so a subclass of Member or Level falls to Case
                     ' Else and gives Nothing.
@@ -119,6 +124,7 @@ Namespace Connectors.Olap
         Public ReadOnly Property Database() As Database Implements ICalculatedMember.Database
             Get
                 Dim MyDatabase As Database
+                If mvarParent Is Nothing Then Return Nothing
                 Select Case True
                     Case mvarParent.GetType Is GetType(Member)
                         MyDatabase = CType(CType(mvarParent, Member).Database, Database)
@@ -140,6 +146,7 @@ Namespace Connectors.Olap
         Public ReadOnly Property Dimension() As Dimension Implements ICalculatedMember.Dimension
             Get
                 Dim MyDimension As Dimension
+                If mvarParent Is Nothing Then Return Nothing
                 Select Case True
                     Case mvarParent.GetType Is GetType(Member)
                         MyDimension = CType(CType(mvarParent, Member).Hierarchy.Dimension, Dimension)
@@ -623,7 +630,7 @@ Namespace Connectors.Olap
                     ExpressionText = OptimizeMdxCommand(Me.Expression)
                     ExpressionText = Replace(ExpressionText, vbCrLf, "<br/>")
                     ExpressionText = Replace(ExpressionText, vbCr, "<br/>")
-                    ExpressionText = Replace(ExpressionText, vbCrLf, "<br/>")
+                    ExpressionText = Replace(ExpressionText, vbLf, "<br/>")
                     ' Every comma gets a line break after it, so long MDX argument lists wrap in
                     ' the tooltip.
                     ExpressionText = Replace(ExpressionText, ",", ",<br/>")
