@@ -95,7 +95,7 @@ Public Class CalculatedMembers
     Public Overloads Function Add(ByVal MyCategory As CalculatedMember) As Integer
 
         If CheckingExistingItem(MyCategory.UniqueName) Then
-            Add = IndexOf(MyCategory)
+            Add = IndexOf(Me.Item(MyCategory.UniqueName))
             GoTo ExitProc
         End If
 
@@ -115,7 +115,7 @@ ExitProc:
         ' present is appended again.
         If MyCheck Then
             If CheckingExistingItem(MyCategory.UniqueName) Then
-                Add = IndexOf(MyCategory)
+                Add = IndexOf(Me.Item(MyCategory.UniqueName))
                 GoTo ExitProc
             End If
         End If
