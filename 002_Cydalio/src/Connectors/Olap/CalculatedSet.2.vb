@@ -159,7 +159,7 @@ Public Class CalculatedSet
             s1 = Cydalio.Common.Constants.CommonRoutines.OptimizeMdxCommand(Me.Expression)
             s1 = Replace(s1, vbCrLf, "<br/>")
             s1 = Replace(s1, vbCr, "<br/>")
-            s1 = Replace(s1, vbCrLf, "<br/>")
+            s1 = Replace(s1, vbLf, "<br/>")
             ' A break after each comma keeps long set lists narrow in the tooltip.
             s1 = Replace(s1, ",", ",<br/>")
 

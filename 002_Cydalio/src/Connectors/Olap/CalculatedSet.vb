@@ -266,7 +266,7 @@ Public Class CalculatedSet
             ' rather than two.
             myExpression = Replace(myExpression, vbCrLf, "<br/>")
             myExpression = Replace(myExpression, vbCr, "<br/>")
-            myExpression = Replace(myExpression, vbCrLf, "<br/>")
+            myExpression = Replace(myExpression, vbLf, "<br/>")
             ' A break is added after each comma so that long argument lists wrap in the tooltip.
             myExpression = Replace(myExpression, ",", ",<br/>")
 

@@ -431,7 +431,7 @@ Namespace Connectors.Olap
                 ' rather than two.
                 mStrExpression = Replace(mStrExpression, vbCrLf, "<br/>")
                 mStrExpression = Replace(mStrExpression, vbCr, "<br/>")
-                mStrExpression = Replace(mStrExpression, vbNewLine, "<br/>")
+                mStrExpression = Replace(mStrExpression, vbLf, "<br/>")
                 ' A break after every comma keeps long argument lists readable in the tooltip.
                 mStrExpression = Replace(mStrExpression, ",", ",<br/>")
 
