@@ -80,9 +80,8 @@ Public Class CalculatedSets
             MyBase.Insert(MyBase.Count, MyCategory)
             AddedItem = MyBase.Count - 1
         Else
-            ' On a name clash the index comes from the passed object, not from the item whose name
-            ' matched.
-            AddedItem = MyBase.IndexOf(MyCategory)
+            ' On a name clash the index comes from the existing item whose name matched.
+            AddedItem = MyBase.IndexOf(Me.Item(MyCategory.Name))
         End If
 
         Return AddedItem
@@ -99,7 +98,7 @@ Public Class CalculatedSets
                 MyBase.Insert(MyBase.Count, MyCategory)
                 AddedItem = MyBase.Count - 1
             Else
-                AddedItem = MyBase.IndexOf(MyCategory)
+                AddedItem = MyBase.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False, a duplicate name is still appended.
