@@ -35,8 +35,8 @@ Public Class AdomdMembers
             Me.Insert(Me.Count, MyCategory)
             iIndex = (Me.Count - 1)
         Else
-            ' IndexOf looks for this object, not for its unique name.
-            iIndex = Me.IndexOf(MyCategory)
+            ' The index of the member already stored under this unique name.
+            iIndex = Me.IndexOf(Me(MyCategory.UniqueName))
         End If
         Return iIndex
     End Function
@@ -50,7 +50,7 @@ Public Class AdomdMembers
                 Me.Insert(Me.Count, MyCategory)
                 iIndex = (Me.Count - 1)
             Else
-                iIndex = Me.IndexOf(MyCategory)
+                iIndex = Me.IndexOf(Me(MyCategory.UniqueName))
             End If
         Else
             ' Without the check, the same member can be added more than once.

@@ -37,7 +37,7 @@ Public Class AdomdPivotMembers
             Dim MyIndex As Integer
             Dim Checked As Boolean = Not .CheckingExistingItem(MyCategory.Member.UniqueName)
             If Not Checked Then
-                MyIndex = .IndexOf(MyCategory)
+                MyIndex = .IndexOf(.Item(MyCategory.Member.UniqueName))
             Else
                 ' Inserting at Count appends, so the new index is Count - 1.
                 .Insert(.Count, MyCategory)
@@ -58,7 +58,7 @@ Public Class AdomdPivotMembers
             Else
                 Checked = Not .CheckingExistingItem(MyCategory.Member.UniqueName)
                 If Not Checked Then
-                    MyIndex = .IndexOf(MyCategory)
+                    MyIndex = .IndexOf(.Item(MyCategory.Member.UniqueName))
                 Else
                     .Insert(.Count, MyCategory)
                     MyIndex = .Count - 1

@@ -19,9 +19,8 @@ Public Class PowerPanelsRepositories
                 Ret = Me.Count - 1
                 Exit Do
             Else
-                ' A duplicate name is not added. The result comes from IndexOf of the passed
-                ' item, not from the name match.
-                Ret = Me.IndexOf(MyCategory)
+                ' A duplicate name is not added. The result is the index of the item with that name.
+                Ret = Me.IndexOf(Me(MyCategory.DisplayName))
                 Exit Do
             End If
         Loop
@@ -42,7 +41,7 @@ Public Class PowerPanelsRepositories
                 Me.Insert(Me.Count, MyCategory)
                 Ret = Me.Count - 1
             Else
-                Ret = Me.IndexOf(MyCategory)
+                Ret = Me.IndexOf(Me(MyCategory.DisplayName))
             End If
         Else
             Me.Insert(Me.Count, MyCategory)

@@ -53,7 +53,7 @@ Public Class UserGroups
             Myindex = Me.Count - 1
         Else
             ' A duplicate GUID leaves the list unchanged.
-            Myindex = Me.IndexOf(MyCategory)
+            Myindex = Me.IndexOf(Me.ItemByGUID(MyCategory.GroupGUID))
         End If
         Return Myindex
     End Function

@@ -28,9 +28,8 @@ Public Class Users
       Insert(Count, MyCategory)
       lResult = Count - 1
     Else
-      ' Duplicate key: returns IndexOf this object, which is -1 unless an equal item is already
-      ' stored.
-      lResult = IndexOf(MyCategory)
+      ' Duplicate key: returns the index of the user stored under that key.
+      lResult = IndexOf(Me(MyCategory.Key))
     End If
     Return lResult
   End Function

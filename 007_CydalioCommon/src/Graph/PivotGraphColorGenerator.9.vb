@@ -34,7 +34,7 @@ Public Class PivotGraphColorSchema2s
     ''' <remarks>
     ''' Note: 
     '''     If the item is added, the index of the new last item is returned. If an item with the same name
-    '''     already exists, the index of the given item in the collection is returned, or -1 if it is not in the collection.
+    '''     already exists, the index of the item with that name is returned.
     ''' </remarks>
     Public Shadows Function Add(ByVal MyCategory As PivotGraphColorGenerator) As Integer
         If CheckingExistingItem(MyCategory.ItemName) = False Then
@@ -44,7 +44,7 @@ Public Class PivotGraphColorSchema2s
             Insert(Count, MyCategory)
             Return Count - 1
         End If
-        Return IndexOf(MyCategory)
+        Return IndexOf(Me(MyCategory.ItemName))
     End Function
 
 

@@ -11,7 +11,7 @@ Public Class PivotGraphColorSchemas
             Insert(Count, MyCategory)
             Return Count - 1
         Else
-            Return IndexOf(MyCategory)
+            Return IndexOf(Me(MyCategory.ItemName))
         End If
     End Function
 

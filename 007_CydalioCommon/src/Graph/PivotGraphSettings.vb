@@ -14,9 +14,8 @@ Public Class PivotGraphSettings
                 Me.Insert(Me.Count, MyCategory)
                 index = Me.Count - 1
             Else
-                ' Nothing is added here; the index comes from IndexOf, which uses the setting's
-                ' own equality, not its name.
-                index = Me.IndexOf(MyCategory)
+                ' Nothing is added here; the index is that of the setting with the same name.
+                index = Me.IndexOf(Me(MyCategory.ItemName))
             End If
         Else
             Me.Insert(Me.Count, MyCategory)

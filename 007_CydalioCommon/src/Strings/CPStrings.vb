@@ -39,9 +39,8 @@ Namespace Strings
                 Insert(List.Count, MyCategory)
                 Add = List.Count - 1
             Else
-                ' IndexOf matches case exactly, unlike the duplicate check, so an entry stored
-                ' with different casing is not found here.
-                Add = IndexOf(MyCategory)
+                ' The index of the stored entry, which may differ in case from the argument.
+                Add = IndexOf(Item(MyCategory))
             End If
         End Function
 

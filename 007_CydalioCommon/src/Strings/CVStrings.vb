@@ -7,8 +7,7 @@ Public Class CVStrings
     End Sub
     ''' <summary>
     ''' Shadows, so the duplicate check runs only when called through a CVStrings reference. Returns
-    ''' the new index, or for a duplicate the case-sensitive IndexOf, which is -1 when the stored
-    ''' entry differs only in case.
+    ''' the new index, or for a duplicate the index of the stored entry, whatever its case.
     ''' </summary>
     Public Shadows Function Add(ByVal MyCategory As String) As Integer
         Dim myReturn As Integer
@@ -22,7 +21,7 @@ Public Class CVStrings
             MyBase.Insert(Me.Count, MyCategory)
             myReturn = Me.Count - 1
         Else
-            myReturn = Me.IndexOf(MyCategory)
+            myReturn = Me.IndexOf(Me(MyCategory))
         End If
         Return myReturn
     End Function
@@ -147,7 +146,7 @@ Public Class CVStringKeyValues
             MyBase.Insert(Me.Count, MyCategory)
             myReturn = Me.Count - 1
         Else
-            myReturn = Me.IndexOf(MyCategory)
+            myReturn = Me.IndexOf(Me(MyCategory))
         End If
 
         Return myReturn

@@ -33,7 +33,7 @@ Namespace ObjectModel
 				' with three fields already held it lands at 2 + 1 and 3 is returned.
 				Return MyBase.List.Count - 1
 			End If
-			Return Me.IndexOf(MyCategory)
+			Return Me.IndexOf(Me(MyCategory.Name))
 
 		End Function
 #End Region

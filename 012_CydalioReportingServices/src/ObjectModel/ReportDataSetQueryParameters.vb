@@ -17,10 +17,10 @@ Public Class ReportDataSetQueryParameters
         ' blnRepeatedReturn is True only when no stored parameter has this name, compared
         ' case-sensitively.
         blnRepeatedReturn = Not CheckingExistingItem(MyCategory.Name)
-        ' A name already present stores nothing, and the position returned is wherever IndexOf
-        ' finds the given object.
+        ' A name already present stores nothing, and the position returned is that of the stored
+        ' parameter with that name.
         If Not blnRepeatedReturn Then
-            Position = Me.IndexOf(MyCategory)
+            Position = Me.IndexOf(Me.Item(MyCategory.Name))
         Else
             Me.Insert(List.Count, MyCategory)
             ' The item went in at the end, so its index is the count minus one. With 3 items

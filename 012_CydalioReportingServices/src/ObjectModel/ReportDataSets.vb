@@ -9,10 +9,10 @@ Namespace ObjectModel
 		End Sub
         Public Function Add(ByVal MyCategory As ReportDataSet) As Integer
 
-            ' A name already in the list is never added twice; the position of the set passed in
-            ' is returned instead of a new index.
+            ' A name already in the list is never added twice; the position of the set with that
+            ' name is returned instead of a new index.
             If CheckingExistingItem(MyCategory.Name) Then
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
 
             ' Appending at Count keeps the returned index exact: with 3 sets, this one goes to

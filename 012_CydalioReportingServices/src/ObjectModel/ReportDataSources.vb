@@ -27,7 +27,7 @@ Namespace ObjectModel
 				FoundIndex = List.Count - 1
 			Else
 				'Retrieve Existing Item in the list
-				FoundIndex = IndexOf(MyCategory)
+				FoundIndex = IndexOf(Me(MyCategory.Name))
 			End If
 			Return FoundIndex
 

@@ -27,7 +27,7 @@ Public Class ReportItemsMatrixs
 
     ''' <summary>
     ''' Names stay unique only through Add. If an item with the same Name is already present,
-    ''' nothing is added and the index of the given item is returned instead.
+    ''' nothing is added and the index of that item is returned instead.
     ''' </summary>
     Public Function Add( _
             ByVal MyCategory As ReportItemsMatrix) As Integer
@@ -37,7 +37,7 @@ Public Class ReportItemsMatrixs
             ' Add returns 3.
             Add = Me.List.Count - 1
         Else
-            Add = Me.IndexOf(MyCategory)
+            Add = Me.IndexOf(Me.Item(MyCategory.Name))
         End If
     End Function
 

@@ -42,9 +42,9 @@ Public Class ReportMdxParameterDefinitions
             Me.Insert(Me.List.Count, MyCategory)
             Add = Me.List.Count - 1
         Else
-            ' A name match returns the position of the passed object, not of the stored item with
-            ' that name. No second copy is added.
-            Add = Me.IndexOf(MyCategory)
+            ' A name match returns the position of the stored item with that name. No second copy
+            ' is added.
+            Add = Me.IndexOf(Me.Item(MyCategory.Name))
         End If
 #If ConfigDebug = "False" Then
         Catch exp As Exception

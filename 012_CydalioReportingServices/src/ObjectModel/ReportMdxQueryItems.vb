@@ -25,7 +25,7 @@ Public Class ReportMdxQueryItems
             ' become 4 and Add returns 3.
             Add = MyBase.List.Count - 1
         Else
-            Add = MyBase.IndexOf(MyCategory)
+            Add = MyBase.IndexOf(Me.Item(MyCategory.UniqueName))
         End If
 
 

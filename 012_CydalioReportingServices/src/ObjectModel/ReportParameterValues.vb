@@ -29,10 +29,8 @@ Namespace ObjectModel
                     Me.Insert(Me.List.Count, MyCategory)
                     Dimension = Me.List.Count - 1
                 Else
-                    ' For a duplicate, the index comes from IndexOf on the object passed in, not
-                    ' on the stored item that matched by Value, so it is meaningful only when that
-                    ' same object is already in the list.
-                    Dimension = Me.IndexOf(MyCategory)
+                    ' For a duplicate, the index is that of the stored item that matched by Value.
+                    Dimension = Me.IndexOf(Me.Item(MyCategory.Value))
                 End If
             Else
                 Me.Insert(Me.List.Count, MyCategory)

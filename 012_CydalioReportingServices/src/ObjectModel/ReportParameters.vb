@@ -20,7 +20,7 @@ Public Class ReportParameters
             ' The new parameter is last, so with 3 items already listed it gets index 3.
             NewIndex = Me.List.Count - 1
         Else
-            NewIndex = Me.IndexOf(MyCategory)
+            NewIndex = Me.IndexOf(Me.Item(MyCategory.Name))
         End If
         Return NewIndex
     End Function

@@ -50,7 +50,7 @@ Namespace ObjectModel
             Else
 
                 ' Set return value to the existing index.
-                lInt_Return = Me.IndexOf(MyCategory)
+                lInt_Return = Me.IndexOf(Me.Item(MyCategory.Name))
 
             End If
 

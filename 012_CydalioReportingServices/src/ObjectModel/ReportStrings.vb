@@ -17,7 +17,7 @@ Namespace ObjectModel
                 ' entries it lands at 3.
                 Add = Me.List.Count - 1
             Else
-                Add = Me.IndexOf(MyCategory)
+                Add = Me.IndexOf(Me(MyCategory))
             End If
         End Function
 

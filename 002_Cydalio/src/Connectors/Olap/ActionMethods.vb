@@ -67,7 +67,7 @@ Public Class ActionMembers
     Public Function Add(MyCategory As ActionMember) As Integer
         Dim Index As Integer
         If CheckingExistingItem(MyCategory.UniqueName) Then
-            Index = Me.IndexOf(MyCategory)
+            Index = Me.IndexOf(Me.Item(MyCategory.UniqueName))
         Else
             Me.Insert(Me.Count, MyCategory)
             ' Inserting at Count appends, so the new item sits at Count - 1. With 3 items, it goes

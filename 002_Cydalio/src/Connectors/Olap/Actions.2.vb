@@ -50,9 +50,9 @@ Public Class Actions
             Me.Insert(Me.Count, MyCategory)
             Return Me.Count - 1
         Else
-            ' A name already present is not inserted again; the index returned comes from IndexOf
-            ' on the passed object, not from the name match.
-            Return IndexOf(MyCategory)
+            ' A name already present is not inserted again; the index returned is that of the action
+            ' whose name matched.
+            Return IndexOf(Item(MyCategory.Name))
         End If
     End Function
 
@@ -61,7 +61,7 @@ Public Class Actions
             If Not CheckingExistingItem(MyCategory.Name) Then
                 Me.Insert(Me.Count, MyCategory)
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False, duplicate names can be stored; the name lookup then returns the

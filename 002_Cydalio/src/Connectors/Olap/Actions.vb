@@ -46,7 +46,7 @@ Namespace Connectors.Olap
             If Not CheckingExistingItem(MyCategory.Name) Then
                 Me.Insert(Me.Count, MyCategory)
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
             ' The new action was appended at the end, so its index is Count - 1; a list of three
             ' actions returns 3.
@@ -57,7 +57,7 @@ Namespace Connectors.Olap
             ' When MyCheck is False the name test is skipped and duplicate names are appended.
             If MyCheck Then
                 If CheckingExistingItem(MyCategory.Name) Then
-                    Return Me.IndexOf(MyCategory)
+                    Return Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             End If
             Me.Insert(Me.Count, MyCategory)

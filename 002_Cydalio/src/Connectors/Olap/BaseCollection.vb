@@ -53,9 +53,8 @@ Public MustInherit Class BaseCollection(Of T As IBaseObject)
 #Region "    Public Methods    "
 
     ''' <summary>
-    ''' Appends only when no item has the same UniqueName. Otherwise it returns IndexOf of the
-    ''' passed object, which matches by equality, not by name. That can be -1 when a different
-    ''' object holds the name.
+    ''' Appends only when no item has the same UniqueName. Otherwise it returns the index of the
+    ''' item that holds that UniqueName.
     ''' </summary>
     Public Function Add(ByVal MyCategory As T) As Integer
         ' Method 2 with checking
@@ -64,7 +63,7 @@ Public MustInherit Class BaseCollection(Of T As IBaseObject)
             Insert(Count, MyCategory)
             Return Count - 1
         End If
-        Return IndexOf(MyCategory)
+        Return IndexOf(Item(MyCategory.UniqueName))
     End Function
 
     Public Function Add(ByVal MyCategory As T, ByVal MyCheck As Boolean) As Integer
@@ -75,7 +74,7 @@ Public MustInherit Class BaseCollection(Of T As IBaseObject)
                 Insert(Count, MyCategory)
                 Return Count - 1
             End If
-            Return IndexOf(MyCategory)
+            Return IndexOf(Item(MyCategory.UniqueName))
         End If
 
         ' Method 1 without checking

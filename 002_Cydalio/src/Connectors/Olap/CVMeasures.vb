@@ -23,7 +23,7 @@ Namespace Connectors.Olap
                         MyBase.Insert(Me.Count, MyCategory)
                         mycollectioncount = Me.Count - 1
                     Else
-                        mycollectioncount = .IndexOf(MyCategory)
+                        mycollectioncount = .IndexOf(.Item(MyCategory.UniqueName))
                     End If
                 Else
                     MyBase.Insert(Me.Count, MyCategory)

@@ -26,7 +26,7 @@ Public Class CVParallelPeriods
             Me.Insert(Me.Count, MyCategory)
             MyIndex = Me.Count - 1
         Else
-            MyIndex = Me.IndexOf(MyCategory)
+            MyIndex = Me.IndexOf(Me.Item(MyCategory.Level.UniqueName, MyCategory.Lag))
         End If
 
         Return MyIndex

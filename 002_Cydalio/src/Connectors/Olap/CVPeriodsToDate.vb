@@ -134,7 +134,7 @@ Namespace Connectors.Olap
                 MyBase.Insert((Me.Count), MyCategory)
                 myResult = (Me.Count - 1)
             Else
-                myResult = Me.IndexOf(MyCategory)
+                myResult = Me.IndexOf(Me.Item(MyCategory.Level.UniqueName))
             End If
             '
             Return myResult

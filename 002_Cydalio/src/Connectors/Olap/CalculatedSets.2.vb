@@ -85,15 +85,14 @@ Namespace Connectors.Olap
 
         ''' <summary>
         ''' Appends the set unless a set with the same name, ignoring case, is already held. In that
-        ''' case nothing is inserted and the result comes from IndexOf on the passed item, not from
-        ''' the name match.
+        ''' case nothing is inserted and the result is the position of the set whose name matched.
         ''' </summary>
         Public Overloads Function Add(ByVal MyCategory As CalculatedSet) As Integer
             If Not CheckingExistingItem(MyCategory.Name) Then
                 Me.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         End Function
 
@@ -103,7 +102,7 @@ Namespace Connectors.Olap
         Public Overloads Function Add(ByVal MyCategory As CalculatedSet, ByVal MyCheck As Boolean) As Integer
             If MyCheck Then
                 If CheckingExistingItem(MyCategory.Name) Then
-                    Return Me.IndexOf(MyCategory)
+                    Return Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             End If
             Me.Insert(Me.Count, MyCategory)

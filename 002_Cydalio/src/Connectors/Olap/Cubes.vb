@@ -91,9 +91,8 @@ Namespace Connectors.Olap
                 Me.Insert(Me.Count, MyCategory)
                 MyIndex = Me.Count - 1
             Else
-                ' Nothing is inserted, and the result comes from IndexOf on the passed object
-                ' rather than from the cube whose name matched.
-                MyIndex = Me.IndexOf(MyCategory)
+                ' Nothing is inserted, and the result is the position of the cube whose name matched.
+                MyIndex = Me.IndexOf(Me.Item(MyCategory.Name))
             End If
             Return MyIndex
         End Function
@@ -112,7 +111,7 @@ Namespace Connectors.Olap
                     Me.Insert(Me.Count, MyCategory)
                     MyIndex = Me.Count - 1
                 Else
-                    MyIndex = Me.IndexOf(MyCategory)
+                    MyIndex = Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             Else
                 Me.Insert(Me.Count, MyCategory)

@@ -44,9 +44,9 @@ Public Class Databases
             MyBase.Insert(MyBase.Count, MyCategory)
             Add = MyBase.Count - 1
         Else
-            ' A name match leaves the list unchanged; IndexOf then searches by the list's equality
-            ' for Database, not by name.
-            Add = MyBase.IndexOf(MyCategory)
+            ' A name match leaves the list unchanged and gives the position of the matching
+            ' database.
+            Add = MyBase.IndexOf(Me.Item(MyCategory.Name))
         End If
     End Function
 
@@ -56,7 +56,7 @@ Public Class Databases
                 MyBase.Insert(MyBase.Count, MyCategory)
                 Add = MyBase.Count - 1
             Else
-                Add = MyBase.IndexOf(MyCategory)
+                Add = MyBase.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False no name check runs, so duplicate names can be stored, and the

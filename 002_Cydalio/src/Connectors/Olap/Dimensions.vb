@@ -57,7 +57,7 @@ Public Class Dimensions
             IndexAdd = Count - 1
         Else
 
-            IndexAdd = Me.IndexOf(MyCategory)
+            IndexAdd = Me.IndexOf(Me.Item(MyCategory.UniqueName))
         End If
 
         Add = IndexAdd
@@ -78,7 +78,7 @@ Public Class Dimensions
                 Me.Insert(Count, MyCategory)
                 IndexAdd = Count - 1
             Else
-                IndexAdd = Me.IndexOf(MyCategory)
+                IndexAdd = Me.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
         Else
             Me.Insert(Count, MyCategory)

@@ -64,9 +64,9 @@ Public Class LevelProperties
             Insert(Me.Count, MyCategory)
             MyPos = Me.Count - 1
         Else
-            ' When the name is already taken nothing is inserted, and the position comes from
-            ' IndexOf on the passed item rather than a name match, so it can be -1.
-            MyPos = IndexOf(MyCategory)
+            ' When the name is already taken nothing is inserted, and the position is that of the
+            ' entry whose name matched.
+            MyPos = IndexOf(Item(MyCategory.Name))
         End If
 
         Return MyPos
@@ -84,7 +84,7 @@ Public Class LevelProperties
                 Insert(Me.Count, MyCategory)
                 MyPos = Me.Count - 1
             Else
-                MyPos = IndexOf(MyCategory)
+                MyPos = IndexOf(Item(MyCategory.Name))
             End If
         Else
             Insert(Me.Count, MyCategory)

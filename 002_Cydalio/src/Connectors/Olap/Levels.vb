@@ -44,7 +44,7 @@ Public Class Levels
 
     ''' <summary>
     ''' A level whose UniqueName already exists, ignoring case, is not added again; the index then
-    ''' comes from IndexOf on the given object.
+    ''' is that of the level whose UniqueName matched.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As Level) As Integer
         Dim Index As Integer
@@ -56,7 +56,7 @@ Public Class Levels
             Insert(Me.Count, MyCategory)
             Index = Me.Count - 1
         Else
-            Index = IndexOf(MyCategory)
+            Index = IndexOf(Item(MyCategory.UniqueName))
         End If
         Return Index
     End Function
@@ -75,7 +75,7 @@ Public Overloads Function Add(ByVal MyCategory As Level, ByVal MyCheck As Boolea
                 Insert(Me.Count, MyCategory)
                 Index = Me.Count - 1
             Else
-                Index = IndexOf(MyCategory)
+                Index = IndexOf(Item(MyCategory.UniqueName))
             End If
         Else
             Insert(Me.Count, MyCategory)

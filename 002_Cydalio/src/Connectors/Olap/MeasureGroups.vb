@@ -88,8 +88,8 @@ Public Class MeasureGroups
             MyBase.Insert(Me.Count, MyCategory)
             Add = (Me.Count - 1)
         Else
-            ' The index is looked up by the passed object, not by the name that matched.
-            Add = IndexOf(MyCategory)
+            ' The index is that of the group whose name matched.
+            Add = IndexOf(Item(MyCategory.Name))
         End If
     End Function
     Public Function Add(ByVal MyCategory As MeasureGroup, ByVal MyCheck As Boolean) As Integer
@@ -100,7 +100,7 @@ Public Class MeasureGroups
             MyBase.Insert(Me.Count, MyCategory)
             Add = (Me.Count - 1)
         Else
-            Add = IndexOf(MyCategory)
+            Add = IndexOf(Item(MyCategory.Name))
         End If
     End Function
 

@@ -117,7 +117,7 @@ Public Class MemberProperties
     End Function
     ''' <summary>
     ''' Appends only when no item has the same UniqueName, ignoring case. When one does, the
-    ''' position comes from IndexOf on this object, not from the name match.
+    ''' position is that of the item whose UniqueName matched.
     ''' </summary>
     Public Function Add(ByVal MyCategory As Cydalio.Connectors.Olap.MemberProperty) As Integer
 
@@ -128,7 +128,7 @@ Public Class MemberProperties
             ' Inserting at Count appends, so Count - 1 is the new item's index.
             Insert(Me.Count, MyCategory)
         Else
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.UniqueName))
         End If
 
         Return Me.Count - 1
@@ -151,7 +151,7 @@ Public Class MemberProperties
                 Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
         Else
             Insert(Me.Count, MyCategory)

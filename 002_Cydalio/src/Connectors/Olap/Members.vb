@@ -42,14 +42,14 @@ Public Class Members
 
     ''' <summary>
     ''' A member whose UniqueName already exists, ignoring case, is not added again; the index then
-    ''' comes from IndexOf on the given object.
+    ''' is that of the member whose UniqueName matched.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As Member) As Integer
         Return Add(MyCategory, True)
     End Function
 
     Public Overloads Function Add(ByVal MyCategory As Member, ByVal MyCheck As Boolean) As Integer
-        If MyCheck AndAlso CheckingExistingItem(MyCategory.UniqueName) Then Return IndexOf(MyCategory)
+        If MyCheck AndAlso CheckingExistingItem(MyCategory.UniqueName) Then Return IndexOf(Item(MyCategory.UniqueName))
         Insert(Me.Count, MyCategory)
         Return Me.Count - 1
     End Function

@@ -21,11 +21,11 @@ Namespace Connectors.Olap
         Public Overloads Function Add(ByVal MyCategory As OlapProperty) As Integer
             Dim MyResult As Integer
             Dim MyExists As Boolean
-            ' MyExists is True when the name is absent. On a clash nothing is added, and IndexOf
-            ' compares by reference, so it returns -1 unless this very instance is already listed.
+            ' MyExists is True when the name is absent. On a clash nothing is added, and the result
+            ' is the position of the entry whose name matched.
             MyExists = Not Me.CheckingExistingItem(MyCategory.Name)
             If MyExists = False Then
-                MyResult = Me.IndexOf(MyCategory)
+                MyResult = Me.IndexOf(Me.Item(MyCategory.Name))
             Else
                 Me.Insert(Me.Count, MyCategory)
                 MyResult = Me.Count - 1
@@ -38,7 +38,7 @@ Namespace Connectors.Olap
             If MyCheck = True Then
                 MyExists = Not Me.CheckingExistingItem(MyCategory.Name)
                 If MyExists = False Then
-                    MyResult = Me.IndexOf(MyCategory)
+                    MyResult = Me.IndexOf(Me.Item(MyCategory.Name))
                 Else
                     Me.Insert(Me.Count, MyCategory)
                     MyResult = Me.Count - 1

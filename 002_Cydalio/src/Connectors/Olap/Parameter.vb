@@ -83,7 +83,7 @@ Namespace Connectors.Olap
                 Insert(Count, MyCategory)
                 MyIndex = Count - 1
             Else
-                MyIndex = IndexOf(MyCategory)
+                MyIndex = IndexOf(Item(MyCategory.Name))
             End If
             Return MyIndex
 

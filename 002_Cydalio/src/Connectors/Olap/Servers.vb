@@ -57,7 +57,7 @@ Public Class Servers
 #Region " Custom List Implementation "
     ''' <summary>
     ''' A server whose NetworkName already exists, in any case, is not inserted. The result then
-    ''' comes from IndexOf on the given object.
+    ''' is the index of the server whose NetworkName matched.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As Server) As Integer
         '---
@@ -68,7 +68,7 @@ Public Class Servers
             Me.Insert(Me.Count, MyCategory)
             MyResult = Me.Count - 1
         Else
-            MyResult = Me.IndexOf(MyCategory)
+            MyResult = Me.IndexOf(Me.Item(MyCategory.NetworkName))
         End If
         Return MyResult
     End Function
@@ -89,7 +89,7 @@ Public Class Servers
                 Me.Insert(Me.Count, MyCategory)
                 MyResult = Me.Count - 1
             Else
-                MyResult = Me.IndexOf(MyCategory)
+                MyResult = Me.IndexOf(Me.Item(MyCategory.NetworkName))
             End If
         Else
             Me.Insert(Me.Count, MyCategory)

@@ -20,9 +20,8 @@ Namespace BIAnalysis.RankStability
             If Not CheckingExistingItem(MyCategory.PanelID) Then
                 Insert(Me.Count, MyCategory)
             Else
-                ' IndexOf compares references here, so a different instance with a matching
-                ' PanelID gives -1, not the stored query's index.
-                Return IndexOf(MyCategory)
+                ' The index of the stored query whose PanelID matched.
+                Return IndexOf(Me(MyCategory.PanelID))
             End If
             Return Me.Count - 1
         End Function

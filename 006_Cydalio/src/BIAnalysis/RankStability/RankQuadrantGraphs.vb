@@ -10,9 +10,8 @@ Namespace BIAnalysis.RankStability
             If Not CheckingExistingItem(MyCategory.Name) Then
                 Insert(Me.Count, MyCategory)
             Else
-                ' IndexOf uses the graph's Equals, not the name match, so this need not be the
-                ' matching graph's index.
-                Return IndexOf(MyCategory)
+                ' The index of the stored graph whose name matched.
+                Return IndexOf(Me(MyCategory.Name))
             End If
             Return Me.Count - 1
         End Function
@@ -26,7 +25,7 @@ Namespace BIAnalysis.RankStability
                     Insert(Me.Count, MyCategory)
                     ReturnValue = Me.Count - 1
                 Else
-                    ReturnValue = IndexOf(MyCategory)
+                    ReturnValue = IndexOf(Me(MyCategory.Name))
                 End If
             Else
                 ' Skips the duplicate check, so two graphs may share a name. Item then returns the

@@ -8,14 +8,14 @@ Public Class CalculatedRowCols
 #Region "Functions"
     ''' <summary>
     ''' Appends only when no entry has the same Index and PivotShowMode; otherwise the list is
-    ''' unchanged and IndexOf of the passed object is returned.
+    ''' unchanged and the index of the stored entry that matched is returned.
     ''' </summary>
     Public Function Add(ByVal MyCategory As CalculatedRowCol) As Integer
         If Not CheckingExistingItem(MyCategory) Then
             Insert(Count, MyCategory)
             Return Count - 1
         Else
-            Return IndexOf(MyCategory)
+            Return IndexOf(Me(MyCategory))
         End If
     End Function
 

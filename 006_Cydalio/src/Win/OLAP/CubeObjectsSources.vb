@@ -15,7 +15,7 @@ Public Class CubeObjectsSources
             ' Appending at Count puts the item last, so with 3 items the new one gets index 3.
             Index = Me.Count - 1
         Else
-            Return IndexOf(MyCategory)
+            Return IndexOf(Me(MyCategory.Cube))
         End If
         Return Index
     End Function
@@ -28,7 +28,7 @@ Public Class CubeObjectsSources
             If Me.CheckingExistingItem(MyCategory.Cube) = False Then
                 Insert(Me.Count, MyCategory)
             Else
-                Return IndexOf(MyCategory)
+                Return IndexOf(Me(MyCategory.Cube))
             End If
         Else
             ' With MyCheck False, duplicates are appended without any comparison.

@@ -28,7 +28,7 @@ Namespace Win.OLAP
                 Me.Insert(Me.Count, MyCategory)
                 Result = Me.Count - 1
             Else
-                Result = Me.IndexOf(MyCategory)
+                Result = Me.IndexOf(Me.Item(MyCategory.Name))
 
             End If
 
@@ -51,7 +51,7 @@ Namespace Win.OLAP
                     Me.Insert(Me.Count, MyCategory)
                     Result = Me.Count - 1
                 Else
-                    Result = Me.IndexOf(MyCategory)
+                    Result = Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             Else
                 ' With MyCheck False the name is not checked, so duplicate names can be added.

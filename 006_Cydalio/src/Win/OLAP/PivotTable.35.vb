@@ -22,7 +22,7 @@ Public Class DBHierarchies
             Insert(Count, MyCategory)
             Return Count - 1
         Else
-            Return IndexOf(MyCategory)
+            Return IndexOf(Me(MyCategory))
         End If
     End Function
     ''' <summary>

@@ -4,7 +4,7 @@ Public Class SparkLineDatas
 
     ''' <summary>
     ''' Skips items whose UniqueName already matches, ignoring case. On a match nothing is inserted,
-    ''' and the index comes from IndexOf of the given object, not from the name match.
+    ''' and the index of the stored item whose name matched is returned.
     ''' </summary>
     Public Shadows Function Add(ByVal MyCategory As SparkLineData) As Integer
         Dim MyIndex As Integer
@@ -12,7 +12,7 @@ Public Class SparkLineDatas
             Me.Insert(Me.Count, MyCategory)
             MyIndex = Me.Count - 1
         Else
-            MyIndex = Me.IndexOf(MyCategory)
+            MyIndex = Me.IndexOf(Me(MyCategory.UniqueName))
         End If
         Return MyIndex
     End Function
@@ -29,7 +29,7 @@ Public Class SparkLineDatas
                 Me.Insert(Me.Count, MyCategory)
                 MyIndex = Me.Count - 1
             Else
-                MyIndex = Me.IndexOf(MyCategory)
+                MyIndex = Me.IndexOf(Me(MyCategory.UniqueName))
             End If
         Else
             Me.Insert(Me.Count, MyCategory)

@@ -1042,7 +1042,7 @@ Public Class KPIViewerSource
                 Me.Insert(Me.List.Count, MyCategory)
                 NewIndex = Me.List.Count - 1
             Else
-                NewIndex = Me.IndexOf(MyCategory)
+                NewIndex = Me.IndexOf(Me.Item(MyCategory.ID))
             End If
 
             Return NewIndex
