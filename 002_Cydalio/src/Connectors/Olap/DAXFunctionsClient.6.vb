@@ -65,7 +65,7 @@ Partial Public Class DAXFunctionsClient
         newPivotQueryFunction.Name = "DIVIDE"
         newPivotQueryFunction.DisplayName = "DIVIDE"
         newPivotQueryFunction.Description = "Performs division and returns alternate result or BLANK() on division by 0."
-        newPivotQueryFunction.Syntax = "DIVIDE(«numerator»,«denominator» [,<alternateresult>])"
+        newPivotQueryFunction.Syntax = "DIVIDE(«numerator»,«denominator» [,«alternateresult»])"
         newPivotQueryFunction.Comment = ""
         ' By the tooltip, DIVIDE(5,2) gives 2.5, DIVIDE(5,0) gives BLANK() and DIVIDE(5,0,1) gives
         ' the alternate result 1.

@@ -177,7 +177,7 @@ Partial Public Class DAXFunctionsClient
         mvarPivotQueryFunction.Name = "SEARCH"
         mvarPivotQueryFunction.DisplayName = "SEARCH"
         mvarPivotQueryFunction.Description = "Returns the number of the character at which a specific character or text string is first found,<br>reading left to right. Search is case-insensitive and accent sensitive."
-        mvarPivotQueryFunction.Syntax = "SEARCH(«find_text»,«within_text»[, [<start_num>][, <NotFoundValue>]])"
+        mvarPivotQueryFunction.Syntax = "SEARCH(«find_text»,«within_text»[, [«start_num»][, «NotFoundValue»]])"
         mvarPivotQueryFunction.Comment = ""
         mvarPivotQueryFunction.Example = "=SEARCH(""n"",""printer"")<br>"
         ' The doubled quotes produce the literal " - " as the text being searched for.
