@@ -11,6 +11,7 @@ Public Class Databases
     Public Sub New(ByRef MyServer As Server)
         mvarObjectID = GuidHelper.GetGUID(False, True)
         mvarShortTooltip = String.Empty
+        mvarServer = MyServer
     End Sub
     Public ReadOnly Property ObjectID() As String Implements IBaseCollection.ObjectID
         Get
