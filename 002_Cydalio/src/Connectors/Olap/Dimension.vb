@@ -289,8 +289,8 @@ Namespace Connectors.Olap
         End Property
 
         ''' <summary>
-        ''' The returned collection is the stored property value when one is present. Otherwise a
-        ''' new empty collection is returned, and adding to that one is not kept.
+        ''' The returned collection is the stored property value when one is present. When the
+        ''' property is absent, a new empty collection is stored first and then returned.
         ''' </summary>
         Public ReadOnly Property InvisibleHierarchies() As Hierarchies Implements IDimension.InvisibleHierarchies
             Get
@@ -298,7 +298,7 @@ Namespace Connectors.Olap
                 Dim TempExpression As Boolean
 
                 MyProperty = Me.OlapProperties("InvisibleHierarchies")
-                If MyProperty Is Nothing = False Then
+                If MyProperty Is Nothing Then
                     Me.SetProperty("InvisibleHierarchies", GetType(Hierarchies), New Hierarchies)
                 End If
 
