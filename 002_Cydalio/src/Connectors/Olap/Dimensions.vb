@@ -246,11 +246,17 @@ Public Class Dimensions
 
             RetVal = New Dimensions
 
-            ' When two dimensions share an ordinal, both lookups return the first of them. Add
-            ' then skips the repeat by name, so the other dimension is left out.
+            ' When two dimensions share an ordinal, each lookup takes the first of them not yet
+            ' added, so every dimension is placed once.
             For i = SortIndex.GetLowerBound(0) To SortIndex.GetUpperBound(0)
 
-                rst = CType(Me.GetDimensionByOrdinal(SortIndex(i)), Dimension)
+                rst = Nothing
+                For Each item1 As Dimension In Me
+                    If item1.Ordinal = SortIndex(i) AndAlso Not RetVal.Contains(item1) Then
+                        rst = item1
+                        Exit For
+                    End If
+                Next
                 ' True here means a dimension was found.
                 _flagNotFound = Not (rst Is Nothing)
                 If _flagNotFound Then
