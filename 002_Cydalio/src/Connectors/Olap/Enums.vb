@@ -404,8 +404,8 @@ Namespace Connectors.Olap
         Smaller
         SmallerOrEqual
         Greater
-        GreaterOrEqual = 7
-        First
+        GreaterOrEqual = 14
+        First = 8
         Last
         Equal = Equals
         EqualTo = Equals
