@@ -47,7 +47,7 @@ Public Class Hierarchies
         ' hierarchy with the same UniqueName is stored.
         bExisting = Not Me.CheckingExistingItem(MyCategory.UniqueName)
         If Not bExisting Then
-            iretval = Me.IndexOf(MyCategory)
+            iretval = Me.IndexOf(Me.Item(MyCategory.UniqueName))
         Else
             ' Inserting at Count appends, so the new index is Count - 1.
             Me.Insert(Me.Count, MyCategory)
@@ -64,7 +64,7 @@ Public Class Hierarchies
         If bCheck Then
             bExisting = Not Me.CheckingExistingItem(MyCategory.UniqueName)
             If Not bExisting Then
-                iretval = Me.IndexOf(MyCategory)
+                iretval = Me.IndexOf(Me.Item(MyCategory.UniqueName))
             Else
                 Me.Insert(Me.Count, MyCategory)
                 iretval = Me.Count - 1
@@ -192,13 +192,14 @@ Public Class Hierarchies
 
         oHierarchies = New Hierarchies
 
-        ' Each sorted ordinal is looked up again. With equal ordinals the first match in list
-        ' order is found each time, and Add's name check keeps it from being added twice.
+        ' Each sorted ordinal is looked up again. Every hierarchy with that ordinal is added in
+        ' list order, and Add's name check keeps each one from being added twice.
         For i = values.GetLowerBound(0) To values.GetUpperBound(0)
-            oHierarchy = CType(GetHierarchyByOrdinal(values(i)), Hierarchy)
-            If Not oHierarchy Is Nothing Then
-                oHierarchies.Add(oHierarchy)
-            End If
+            For Each oHierarchy In Me
+                If CType(oHierarchy.Ordinal, Integer).Equals(values(i)) Then
+                    oHierarchies.Add(oHierarchy)
+                End If
+            Next oHierarchy
         Next i
 
         GetHierarchiesByOrdinal = oHierarchies
