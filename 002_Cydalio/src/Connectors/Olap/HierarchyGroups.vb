@@ -53,7 +53,7 @@ Namespace Connectors.Olap
 
         ''' <summary>
         ''' The group is appended unless one with the same name, ignoring case, is already present.
-        ''' In that case nothing is added and the list index of this object is returned.
+        ''' In that case nothing is added and the list index of the existing group is returned.
         ''' </summary>
         Overloads Function Add(ByVal MyCategory As HierarchyGroup) As Integer
             ' Checking Duplicate
@@ -61,7 +61,7 @@ Namespace Connectors.Olap
                 ' Inserting at Count appends, so the new group sits at Count - 1.
                 Insert(Me.Count, MyCategory)
             Else
-                Return IndexOf(MyCategory)
+                Return IndexOf(Me.Item(MyCategory.Name))
             End If
 
             Return (Me.Count - 1)
@@ -80,7 +80,7 @@ Namespace Connectors.Olap
                 If mustCreate Then
                     Insert(Me.Count, MyCategory)
                 Else
-                    Return IndexOf(MyCategory)
+                    Return IndexOf(Me.Item(MyCategory.Name))
                 End If
             Else
                 Insert(Me.Count, MyCategory)
