@@ -220,7 +220,9 @@ Public Class KPI
                     End If
                 Next
                 ' Removes the trailing backslash added after the last segment.
-                myTemp = Left(myTemp, myTemp.Length - 1)
+                If myTemp.Length > 0 Then
+                    myTemp = Left(myTemp, myTemp.Length - 1)
+                End If
                 Return myTemp
             End If
         End If
