@@ -94,15 +94,15 @@ Namespace Connectors.Olap
 			Dim S As Boolean
 			I = 0
 			If Count > 0 Then
-				' Only the first item is compared. If it is shallower, the group goes in at index
-				' 1, and if it is deeper, at index 0.
-				If Me.Item(I).GroupLevelDepth < MyKPIGroup.GroupLevelDepth Then
+				' Moves past every item that is shallower than the new group.
+				Do While I < Count AndAlso Me.Item(I).GroupLevelDepth < MyKPIGroup.GroupLevelDepth
 					I = I + 1
-				ElseIf Me.Item(I).GroupLevelDepth = MyKPIGroup.GroupLevelDepth Then
+				Loop
+				If I < Count AndAlso Me.Item(I).GroupLevelDepth = MyKPIGroup.GroupLevelDepth Then
 					' With equal depth, this moves past each item whose DisplayFolder sorts before
-					' the new one. The loop does not check depth once it starts.
+					' the new one. The loop stops at the first item of another depth.
 					Do
-						S = Me.Item(I).DisplayFolder < MyKPIGroup.DisplayFolder
+						S = Me.Item(I).GroupLevelDepth = MyKPIGroup.GroupLevelDepth AndAlso Me.Item(I).DisplayFolder < MyKPIGroup.DisplayFolder
 						If Not S Then Exit Do
 						I = I + 1
 					Loop Until I >= Count
@@ -119,9 +119,8 @@ Namespace Connectors.Olap
 					Insert(Count, MyCategory)
 					Idx = Count - 1
 				Else
-					' The index comes from IndexOf on this object, not from the name match. If a
-					' different object has the same name, the result can be -1.
-					Idx = IndexOf(MyCategory)
+					' The index is that of the group already in the list whose name matched.
+					Idx = IndexOf(Me.Item(MyCategory.Name))
 				End If
 			Else
 				Insert(Count, MyCategory)
