@@ -54,7 +54,7 @@ Namespace Connectors.Olap
                 Insert(Me.Count, MyCategory)
                 IndexToInsert = Me.Count - 1
             Else
-                IndexToInsert = Me.IndexOf(MyCategory)
+                IndexToInsert = Me.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
             Return IndexToInsert
         End Function
@@ -75,7 +75,7 @@ Namespace Connectors.Olap
                     IndexToInsert = Me.Count - 1
                 Else
                     'The Level already exist, there is no need to add it to the list
-                    IndexToInsert = Me.IndexOf(MyCategory)
+                    IndexToInsert = Me.IndexOf(Me.Item(MyCategory.UniqueName))
                 End If
             Else
                 Insert(Me.Count, MyCategory)
