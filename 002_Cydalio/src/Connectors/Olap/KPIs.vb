@@ -54,7 +54,7 @@ Namespace Connectors.Olap
                 ' that is then not added.
                 MyCategory.ExtractGroupLevelDepth()
                 ' Names are compared case-insensitively. When the name is already present the KPI
-                ' is not inserted, and its index is looked up with IndexOf instead.
+                ' is not inserted, and the index of the KPI already holding that name is returned.
                 If Not CheckingExistingItem(MyCategory.Name) Then
                     ' Inserting at Count appends, so the new item sits at Count - 1. For example,
                     ' with 3 items already present it lands at index 2.
@@ -62,7 +62,7 @@ Namespace Connectors.Olap
 
                     MyIndex = Count - 1
                 Else
-                    MyIndex = IndexOf(MyCategory)
+                    MyIndex = IndexOf(Item(MyCategory.Name))
                 End If
 
                 Return MyIndex
@@ -80,7 +80,7 @@ Namespace Connectors.Olap
                     MyChecked = Not CheckingExistingItem(MyCategory.Name)
 
                     If Not MyChecked Then
-                        MyIndex = IndexOf(MyCategory)
+                        MyIndex = IndexOf(Item(MyCategory.Name))
                     Else
                         Insert(Count, MyCategory)
                         MyIndex = Count - 1
