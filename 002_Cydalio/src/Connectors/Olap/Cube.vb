@@ -709,8 +709,7 @@ Namespace Connectors.Olap
         ''' <summary>
         ''' Returns Nothing for a null or empty name. The unique name is the cube's unique name
         ''' followed by the bracketed group name, so cube "[Sales]" and group "Regions" give
-        ''' "[Sales].[Regions]". Exceptions are swallowed, and the group built before a failure is
-        ''' still returned.
+        ''' "[Sales].[Regions]". Exceptions are swallowed, and a failure returns Nothing.
         ''' </summary>
         Public Function CreateNamedSetGroup(ByVal MyGroupName As String, Optional ByVal MyDescription As String = "") As NamedSetGroup
             Dim MyResult As NamedSetGroup = Nothing
@@ -727,6 +726,7 @@ Namespace Connectors.Olap
 
                 Me.Server.OnSolutionObjects(SolutionObjectsEnum.AddNamedSetGroup, CObj(MyResult))
             Catch ex As Exception
+                MyResult = Nothing
             End Try
 
             Return MyResult
@@ -734,10 +734,12 @@ Namespace Connectors.Olap
 
         Public Function EditNamedSetGroup(ByRef MyMember As NamedSetGroup) As Boolean
             Me.Server.OnSolutionObjects(SolutionObjectsEnum.EditNamedSetGroup, CObj(MyMember))
+            Return True
         End Function
 
         Public Function RemoveNamedSetGroup(ByRef MyMember As NamedSetGroup) As Boolean
             Me.Server.OnSolutionObjects(SolutionObjectsEnum.RemoveNamedSetGroup, CObj(MyMember))
+            Return True
         End Function
 
         ''' <summary>

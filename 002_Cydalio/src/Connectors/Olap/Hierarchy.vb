@@ -545,12 +545,15 @@ Partial Public Class Hierarchy
     End Property
     Public Function AddCalculatedMember(MyMember As CalculatedMember) As Boolean
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.AddMeasure, MyMember)
+        Return True
     End Function
     Public Function EditCalculatedMember(MyMember As CalculatedMember) As Boolean Implements IHierarchy.EditCalculatedMember
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.EditMeasure, MyMember)
+        Return True
     End Function
     Public Function RemoveCalculatedMember(MyMember As CalculatedMember) As Boolean Implements IHierarchy.RemoveCalculatedMember
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.RemoveMeasure, MyMember)
+        Return True
     End Function
 
     ''' <summary>
@@ -574,12 +577,15 @@ Partial Public Class Hierarchy
     End Property
     Public Function AddCalculatedSet(MyMember As CalculatedSet) As Boolean Implements IHierarchy.AddCalculatedSet
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.AddMeasure, MyMember)
+        Return True
     End Function
     Public Function EditCalculatedSet(MyMember As CalculatedSet) As Boolean Implements IHierarchy.EditCalculatedSet
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.EditMeasure, MyMember)
+        Return True
     End Function
     Public Function RemoveCalculatedSet(MyMember As CalculatedSet) As Boolean Implements IHierarchy.RemoveCalculatedSet
         Me.Server.OnSolutionObjects(SolutionObjectsEnum.RemoveMeasure, MyMember)
+        Return True
     End Function
     Public ReadOnly Property IsLevelPropertiesDefined() As Boolean Implements IHierarchy.IsLevelPropertiesDefined
         Get

@@ -293,7 +293,7 @@ Namespace Connectors.Olap
             mvarReturn = mvarReturn & "AddCalculatedMembers" & vbCrLf & "(" & vbCrLf
             mvarReturn = mvarReturn & Me.UniqueName & ".MEMBERS"
             mvarReturn = mvarReturn & vbCrLf & ")" & vbCrLf
-            If MyIncludeMemberProperties = True AndAlso Me.LevelProperties.Count > 0 Then
+            If MyIncludeMemberProperties = True AndAlso Me.LevelProperties IsNot Nothing AndAlso Me.LevelProperties.Count > 0 Then
                 mvarString = ""
                 For I As Integer = 0 To Me.LevelProperties.Count - 1
                     ' The comma goes before every entry except the first, so the list has no
@@ -438,10 +438,11 @@ Namespace Connectors.Olap
                 ' With a level unique name of [Time].[Year] and the name Q, this gives
                 ' [Time].[Year].[Q].
                 dsnReturn.UniqueName = String.Concat(Me.UniqueName, ".[", dsnReturn.Name, "]")
-                ' The group is built locally before the server call and any exception is
-                ' swallowed, so the caller gets the group object even when this call fails.
+                ' The group is built locally before the server call. When this call fails the
+                ' exception is swallowed and the caller gets Nothing.
                 Me.Server.OnSolutionObjects(SolutionObjectsEnum.CreateMeasureGroup, dsnReturn)
             Catch mvarException As System.Exception
+                dsnReturn = Nothing
             End Try
 
             Return dsnReturn
@@ -449,10 +450,12 @@ Namespace Connectors.Olap
 
         Public Function EditMeasureGroup(ByVal MyMember As Cydalio.Connectors.Olap.MeasureGroup) As System.Boolean Implements Cydalio.Connectors.Olap.ILevel.EditMeasureGroup
             Me.Server.OnSolutionObjects(SolutionObjectsEnum.EditMeasureGroup, MyMember)
+            Return True
         End Function
 
         Public Function RemoveMeasureGroup(ByVal MyMember As Cydalio.Connectors.Olap.MeasureGroup) As System.Boolean Implements Cydalio.Connectors.Olap.ILevel.RemoveMeasureGroup
             Me.Server.OnSolutionObjects(SolutionObjectsEnum.RemoveMeasureGroup, MyMember)
+            Return True
         End Function
 
         Public Overrides Sub SetToolTip()
