@@ -270,6 +270,7 @@ Partial Public Class LevelSearch
             _SearchMdx &= _CubeName & vbNewLine
 
         Catch ex As Exception
+            _SearchMdx = String.Empty
         End Try
 
         Return _SearchMdx

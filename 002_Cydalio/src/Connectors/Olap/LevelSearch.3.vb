@@ -36,7 +36,7 @@ Partial Public Class LevelSearch
 
             fUnlimited = True
             For i = 0 To SearchConditions.Count - 1
-                ValueExists = Not (SearchConditions(i).ConditionType = SearchConditionTypeEnum.Unlimited)
+                ValueExists = Not (SearchConditions(i).ConditionType = SearchConditionTypeEnum.Unlimited) OrElse (SearchConditions(i).HasValues AndAlso SearchConditions(i).IncludeValues)
                 If ValueExists Then
                     fUnlimited = False
                     Exit For
@@ -145,17 +145,18 @@ Partial Public Class LevelSearch
                     For MyElement = 0 To SearchConditions(i).Values.Count - 1
                         oMember = SearchConditions(i).Values(MyElement)
 
+                        ValueExists = j.EndsWith("," & vbCrLf)
                         Select Case oMember.SeachType
                             Case SearchOperatorTypeEnum.None
-                                j &= "AND" & vbCrLf
+                                j &= If(ValueExists, "", "AND" & vbCrLf)
                             Case SearchOperatorTypeEnum.And
-                                j &= "AND" & vbCrLf
+                                j &= If(ValueExists, "", "AND" & vbCrLf)
                             Case SearchOperatorTypeEnum.OR
-                                j &= "OR" & vbCrLf
+                                j &= If(ValueExists, "", "OR" & vbCrLf)
                             Case SearchOperatorTypeEnum.AndNot
-                                j &= "AND NOT" & vbCrLf
+                                j &= If(ValueExists, "NOT", "AND NOT") & vbCrLf
                             Case SearchOperatorTypeEnum.OrNot
-                                j &= "OR NOT" & vbCrLf
+                                j &= If(ValueExists, "NOT", "OR NOT") & vbCrLf
                         End Select
 
                         Select Case oMember.ConditionType
@@ -277,7 +278,7 @@ Partial Public Class LevelSearch
             j &= "FROM" & vbCrLf
             j &= CubeName & vbCrLf
         Catch ex As Exception
-
+            j = String.Empty
         End Try
 
         Return j
