@@ -75,9 +75,8 @@ Public Class Measures
             MyBase.Insert(Me.Count, MyCategory)
             Add = (Me.Count - 1)
         Else
-            ' The index is looked up by the passed object, so it can differ from the position of
-            ' the measure whose UniqueName matched.
-            Add = IndexOf(MyCategory)
+            ' The index is that of the measure already in the list whose UniqueName matched.
+            Add = IndexOf(Me.Item(MyCategory.UniqueName))
         End If
     End Function
     Public Function Add(ByVal MyCategory As Measure, ByVal MyCheck As Boolean) As Integer
@@ -88,7 +87,7 @@ Public Class Measures
             MyBase.Insert(Me.Count, MyCategory)
             Add = (Me.Count - 1)
         Else
-            Add = IndexOf(MyCategory)
+            Add = IndexOf(Me.Item(MyCategory.UniqueName))
         End If
     End Function
     Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean
