@@ -244,6 +244,7 @@ Public Class NamedSet
         Dim strRow As String
         Dim strToolTip As String
         Dim strExpression As String
+        Dim intCut As Integer
 
         ' The tooltip is built only once and then kept in ShortTooltip until that property is
         ' cleared.
@@ -291,16 +292,18 @@ Public Class NamedSet
                 ' break.
                 strExpression = Replace(strExpression, vbCrLf, "<br/>")
                 strExpression = Replace(strExpression, vbCr, "<br/>")
-                strExpression = Replace(strExpression, vbCrLf, "<br/>")
+                strExpression = Replace(strExpression, vbLf, "<br/>")
                 ' A break is added after every comma so that long argument lists wrap.
                 strExpression = Replace(strExpression, ",", ",<br/>")
 
                 strRow = "<tr><td><b><parm>@Expression</parm></b></td><td></tr>"
 
-                ' The 100-character cut counts the inserted <br/> tags and is followed by an
-                ' ellipsis.
+                ' The 100-character cut counts the inserted <br/> tags, ends before a tag it would
+                ' split, and is followed by an ellipsis.
                 If strExpression.Length > 100 Then
-                    strRow = Replace(strRow, "@Expression", strExpression.Substring(0, Math.Min(100, strExpression.Length)) & "...")
+                    intCut = strExpression.IndexOf("<br/>", 96, StringComparison.Ordinal)
+                    If intCut < 0 OrElse intCut >= 100 Then intCut = 100
+                    strRow = Replace(strRow, "@Expression", strExpression.Substring(0, intCut) & "...")
                 Else
                     strRow = Replace(strRow, "@Expression", strExpression)
                 End If
