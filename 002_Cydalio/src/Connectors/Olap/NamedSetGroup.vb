@@ -118,16 +118,19 @@ Namespace Connectors.Olap
         ''' </summary>
         Public Overloads Function RemoveNamedSet(ByRef MyMember As NamedSet) As Boolean Implements INamedSetGroup.RemoveNamedSet
             Server.OnSolutionObjects(SolutionObjectsEnum.Remove, MyMember)
+            Return True
         End Function  ' RemoveNamedSet
 
 
         Public Overloads Function EditNamedSet(ByRef MyMember As NamedSet) As Boolean Implements INamedSetGroup.EditNamedSet
             Server.OnSolutionObjects(SolutionObjectsEnum.Edit, MyMember)
+            Return True
         End Function  ' EditNamedSet
 
 
         Public Overloads Function [CreateNamedSet](ByVal MyMember As NamedSet) As Boolean Implements INamedSetGroup.CreateNamedSet
             Server.OnSolutionObjects(SolutionObjectsEnum.Create, MyMember)
+            Return True
         End Function  ' CreateNamedSet
 
 #End Region
