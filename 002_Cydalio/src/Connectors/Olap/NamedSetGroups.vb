@@ -103,7 +103,7 @@ Namespace Connectors.Olap
                 ' already present the new one lands at 3.
                 result = Me.Count - 1
             Else
-                result = Me.IndexOf(MyCategory)
+                result = Me.IndexOf(Me.Item(MyCategory.Name))
             End If
 
             Return result
@@ -128,7 +128,7 @@ Namespace Connectors.Olap
                     Me.Insert(Me.Count, MyCategory)
                     result = Me.Count - 1
                 Else
-                    result = Me.IndexOf(MyCategory)
+                    result = Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             Else
                 ' Without the check, groups with the same name can be added; the string indexer
