@@ -56,7 +56,7 @@ Namespace Connectors.Olap
                 Insert(Count, MyCategory)
                 MyIndex = Count - 1
             Else
-                MyIndex = IndexOf(MyCategory)
+                MyIndex = IndexOf(Item(MyCategory.UniqueName))
             End If
             Return MyIndex
 
@@ -69,7 +69,7 @@ Namespace Connectors.Olap
                     Insert(Count, MyCategory)
                     MyIndex = Count - 1
                 Else
-                    MyIndex = IndexOf(MyCategory)
+                    MyIndex = IndexOf(Item(MyCategory.UniqueName))
                 End If
             Else
                 Insert(Count, MyCategory)
