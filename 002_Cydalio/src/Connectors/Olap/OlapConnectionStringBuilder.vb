@@ -37,7 +37,7 @@ Namespace Connectors.Olap
 
             Try
                 If Dictionary.Count > 0 Then
-                    If Dictionary.ContainsKey(MyKey) AndAlso Not Dictionary.TryGetValue(MyKey, MyValue) Then
+                    If Dictionary.ContainsKey(MyKey) Then
                         Dictionary(MyKey) = MyValue
                     Else
                         Dictionary.Add(MyKey, MyValue)
