@@ -45,8 +45,8 @@ Namespace Connectors.Olap
                     I = Me.Count - 1
 
                 Else
-                    ' The index is looked up from the passed object itself, not from its name.
-                    I = Me.IndexOf(MyCategory)
+                    ' The index is looked up from the existing item with the same name.
+                    I = Me.IndexOf(Me.Item(MyCategory.DisplayName))
                     'let the index = the existing index
 
                 End If
@@ -73,7 +73,7 @@ Namespace Connectors.Olap
 
                 I = Me.Count - 1
             Else
-                I = Me.IndexOf(MyCategory)
+                I = Me.IndexOf(Me.Item(MyCategory.DisplayName))
                 'let the index = the existing index
             End If
             Return I
@@ -163,8 +163,8 @@ Namespace Connectors.Olap
             End Get
         End Property
         ''' <summary>
-        ''' Reads the field directly, so PivotQueryFunctions must have been read at least once
-        ''' before this, or Count is called on Nothing. Example result: "Name : Sales", a new line,
+        ''' Reads the list through PivotQueryFunctions, which creates it when needed.
+        ''' Example result: "Name : Sales", a new line,
         ''' then "Functions : 3".
         ''' </summary>
         Public Overrides ReadOnly Property ShortTooltip() As String
@@ -174,7 +174,7 @@ Namespace Connectors.Olap
                 mvarTip = ""
                 mvarTip = "Name : " & Me.DisplayName & vbNewLine
 
-                mvarTip = mvarTip & "Functions : " & mvarPivotQueryFunctions.Count.ToString
+                mvarTip = mvarTip & "Functions : " & Me.PivotQueryFunctions.Count.ToString
 
 
                 Return mvarTip
@@ -222,7 +222,7 @@ Namespace Connectors.Olap
                     I = Me.Count - 1
                 Else
 
-                    I = Me.IndexOf(MyCategory)
+                    I = Me.IndexOf(Me.Item(MyCategory.Name))
 
                     'let the index = the existing index
 
@@ -244,7 +244,7 @@ Namespace Connectors.Olap
                 Me.Insert(Me.Count, MyCategory)
                 I = Me.Count - 1
             Else
-                I = Me.IndexOf(MyCategory)
+                I = Me.IndexOf(Me.Item(MyCategory.Name))
                 'let the index = the existing index
             End If
 
