@@ -169,7 +169,7 @@ Public Class SearchCondition
 
     Public ReadOnly Property IncludesMemberProperties As Boolean Implements ISearchCondition.IncludesMemberProperties
         Get
-            If mvarMemberPropertyConditions.Count > 0 Then
+            If mvarMemberPropertyConditions IsNot Nothing AndAlso mvarMemberPropertyConditions.Count > 0 Then
                 Return True
             Else
                 Return False
