@@ -435,13 +435,13 @@ Namespace Connectors.Olap
         MDACTION_TYPE_DATASET = &H8
 
         ''' <summary>   MDACTION_TYPE_ROWSET</summary>
-        MDACTION_TYPE_ROWSET = 10
+        MDACTION_TYPE_ROWSET = &H10
 
         '''<summary>MDACTION_TYPE_COMMANDLINE.</summary>
-        MDACTION_TYPE_COMMANDLINE = 20
+        MDACTION_TYPE_COMMANDLINE = &H20
 
         '''<summary>MDACTION_TYPE_PROPRIETARY</summary>
-        MDACTION_TYPE_PROPRIETARY = 40
+        MDACTION_TYPE_PROPRIETARY = &H40
     End Enum
 
     ''' <summary>
