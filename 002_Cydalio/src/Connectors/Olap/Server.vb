@@ -103,7 +103,7 @@ Namespace Connectors.Olap
 
         Public ReadOnly Property ProviderVersion As String
             Get
-                Dim MyOlapProperty As OlapProperty = Me.OlapProperties("ServerVersion")
+                Dim MyOlapProperty As OlapProperty = Me.OlapProperties("ProviderVersion")
                 If MyOlapProperty Is Nothing OrElse MyOlapProperty.Value Is Nothing Then
                     Return "(not available)"
                 Else
@@ -119,7 +119,7 @@ Namespace Connectors.Olap
         End Property
         Public ReadOnly Property ServerVersion As String
             Get
-                Dim MyOlapProperty As OlapProperty = Me.OlapProperties("ProviderVersion")
+                Dim MyOlapProperty As OlapProperty = Me.OlapProperties("ServerVersion")
                 If MyOlapProperty Is Nothing OrElse MyOlapProperty.Value Is Nothing Then
                     Return "(not available)"
                 Else
