@@ -21,6 +21,7 @@ Namespace Olap.Data
         Dim mvarSmartTable As SmartTable
 
         Friend Sub New(ByRef MySmartTable As SmartTable)
+            mvarSmartTable = MySmartTable
         End Sub
 
         Public Shadows Function Clone(ByRef MySmartTable As SmartTable) As SmartColumns
