@@ -46,7 +46,7 @@ Public Class IconSetCell
 
     Public ReadOnly Property FormattedValue As String Implements IIconSetCell.FormattedValue
         Get
-            Return FormatNumber(Me.Value * 100, 2, TriState.True, TriState.False, TriState.True) & "%"
+            Return FormatNumber(Me.Value, 2, TriState.True, TriState.False, TriState.True)
         End Get
     End Property
 
