@@ -89,6 +89,7 @@ Namespace Olap.Data
         End Sub
         Public Function Clone() As StaticLevel
             Dim MyNewItem As New StaticLevel
+            MyNewItem.TP = Me.TP
             MyNewItem.CP = Me.CP
             MyNewItem.UN = Me.UN
             MyNewItem.LD = Me.LD
