@@ -30,8 +30,8 @@ Namespace Olap.Data
 
         ''' <summary>
         ''' The hierarchy collection goes through its own Clone instead of sharing the reference.
-        ''' mvarPivotHierarchies is assigned only by the PivotHierarchies getter, so it stays
-        ''' Nothing until that getter runs, and the .Clone call then throws NullReferenceException.
+        ''' mvarPivotHierarchies is assigned only by the PivotHierarchies getter, so the clone
+        ''' reads through that getter, which creates the collection when it is still Nothing.
         ''' </summary>
         Public Function Clone() As PivotAxis
 
@@ -41,7 +41,7 @@ Namespace Olap.Data
                 objAxis.mvarAxisClause = .mvarAxisClause
                 objAxis.mvarAxisDimensionPropertiesClause = .mvarAxisDimensionPropertiesClause
                 objAxis.mvarDimensionPropertiesString = .mvarDimensionPropertiesString
-                objAxis.mvarPivotHierarchies = CType(.mvarPivotHierarchies.Clone, PivotHierarchies)
+                objAxis.mvarPivotHierarchies = CType(.PivotHierarchies.Clone, PivotHierarchies)
                 objAxis.mvarAxisWithProperties = .mvarAxisWithProperties
                 objAxis.mvarAxisWithMeasures = .mvarAxisWithMeasures
             End With
@@ -134,15 +134,16 @@ Namespace Olap.Data
         Public ReadOnly Property DimensionPropertiesString(ByVal MyRemoveToken As Boolean) As String
             Get
                 ' mvarDimensionPropertiesString is filled only by the NoDimensionPropertiesString
-                ' getter, so this returns an empty string until that getter has been read. With
-                ' MyRemoveToken True, the stored field itself is overwritten, not just the
+                ' getter, so that getter is read first to refresh the field from the current MDX.
+                ' With MyRemoveToken True, the stored field itself is overwritten, not just the
                 ' returned value.
+                Dim strAxisSet As String = Me.NoDimensionPropertiesString
                 If mvarDimensionPropertiesString <> "" AndAlso MyRemoveToken Then
-                    ' Replace uses its default binary comparison here, so only the upper-case
-                    ' token is removed, although the search that filled the field matched any
-                    ' case. Text after the token keeps its leading space.
+                    ' Replace uses a text comparison here, so the token is removed in any case,
+                    ' like the search that filled the field. Text after the token keeps its
+                    ' leading space.
                     mvarDimensionPropertiesString = Replace(mvarDimensionPropertiesString,
-                            "DIMENSION PROPERTIES", "")
+                            "DIMENSION PROPERTIES", "", 1, -1, CompareMethod.Text)
                 End If
                 Return mvarDimensionPropertiesString
 
@@ -805,8 +806,8 @@ Namespace Olap.Data
 
                 returnString = ""
                 ' Every read clears this field and fills it again below. DimensionPropertiesString
-                ' therefore shows the current MDX only after this getter has run, and each
-                ' fragment builder refreshes it as a side effect.
+                ' reads this getter first, and each fragment builder refreshes the field as a
+                ' side effect.
                 mvarDimensionPropertiesString = ""
 
                 ' CompareMethod.Text makes the token search case-insensitive. InStr is 1-based and
@@ -869,8 +870,8 @@ Namespace Olap.Data
         End Property
 
         ''' <summary>
-        ''' Created on first read and never Nothing afterwards. Clone relies on this getter having
-        ''' run.
+        ''' Created on first read and never Nothing afterwards. Clone reads the collection through
+        ''' this getter.
         ''' </summary>
         Public ReadOnly Property PivotHierarchies As PivotHierarchies Implements IPivotAxis.PivotHierarchies
             Get
