@@ -99,9 +99,9 @@ Public Class PivotCellComment
 		' ParserXMLNode reads it back; Row 12 gives <Row><![CDATA[12]]></Row>.
 		sbBuffer.Append(Replace("<Row><![CDATA[XXX]]></Row>", "XXX", XmlConvert.ToString(Row)))
 		sbBuffer.Append(Replace("<Col><![CDATA[XXX]]></Col>", "XXX", XmlConvert.ToString(Col)))
-		sbBuffer.Append(Replace("<Comments><![CDATA[XXX]]></Comments>", "XXX", Comments))
-		sbBuffer.Append(Replace("<PivotMeasure><![CDATA[XXX]]></PivotMeasure>", "XXX", PivotMeasure))
-		sbBuffer.Append(Replace("<Members><![CDATA[XXX]]></Members>", "XXX", Members.GetCaption()))
+		sbBuffer.Append(Replace("<Comments><![CDATA[XXX]]></Comments>", "XXX", Replace(Comments, "]]>", "]]]]><![CDATA[>")))
+		sbBuffer.Append(Replace("<PivotMeasure><![CDATA[XXX]]></PivotMeasure>", "XXX", Replace(PivotMeasure, "]]>", "]]]]><![CDATA[>")))
+		sbBuffer.Append(Replace("<Members><![CDATA[XXX]]></Members>", "XXX", Replace(Members.GetCaption(), "]]>", "]]]]><![CDATA[>")))
 		sbBuffer.Append("</PivotCellNote>")
 		Return sbBuffer.ToString()
 	End Function
