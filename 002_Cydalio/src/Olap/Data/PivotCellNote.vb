@@ -165,11 +165,12 @@ Namespace Olap.Data
 
             objSB.Append(Replace("<Col><![CDATA[XXX]]></Col>", "XXX", XmlConvert.ToString(Me.Col)))
 
-            objSB.Append(Replace("<Comments><![CDATA[XXX]]></Comments>", "XXX", Me.Comments))
+            ' A "]]>" inside the text is split across two CDATA sections; InnerText joins them back.
+            objSB.Append(Replace("<Comments><![CDATA[XXX]]></Comments>", "XXX", Replace(Me.Comments, "]]>", "]]]]><![CDATA[>")))
 
-            objSB.Append(Replace("<PivotMeasure><![CDATA[XXX]]></PivotMeasure>", "XXX", Me.PivotMeasure))
+            objSB.Append(Replace("<PivotMeasure><![CDATA[XXX]]></PivotMeasure>", "XXX", Replace(Me.PivotMeasure, "]]>", "]]]]><![CDATA[>")))
 
-            objSB.Append(Replace("<Members><![CDATA[XXX]]></Members>", "XXX", Me.Members.GetCaption))
+            objSB.Append(Replace("<Members><![CDATA[XXX]]></Members>", "XXX", Replace(Me.Members.GetCaption, "]]>", "]]]]><![CDATA[>")))
 
             ' Now write the node close
             objSB.Append("</PivotCellNote>")
