@@ -94,7 +94,7 @@ Namespace Olap.Data
                             sb.Append("WHERE|" & Me.WhereClause)
                         End If
 
-                        result = Trim(sb.ToString)
+                        result = Trim(sb.ToString.Replace("|", " "))
                     Else
                         result = String.Empty
                     End If
@@ -143,7 +143,7 @@ Namespace Olap.Data
                             sb.Append("WHERE|" & Me.WhereClause)
                         End If
 
-                        result = Trim(sb.ToString)
+                        result = Trim(sb.ToString.Replace("|", " "))
                     Else
                         result = String.Empty
                     End If
