@@ -203,7 +203,7 @@ Namespace Olap.Data
             Dim myWith As PivotWithMember
 
             Try
-                If Not String.IsNullOrEmpty(myEvaluationString) Then
+                If Not String.IsNullOrEmpty(MyWithMdx) Then
                     Me.WithClause = MyWithMdx
 
                     If Me.PivotWithMembers.Count > 0 Then
