@@ -53,6 +53,7 @@ Partial Public Class PivotData
                         If wColumn Is Nothing Then
                             wHierarchy = wCubeColumnLevel.Hierarchy
                             wColumn = New PivotHierarchy(wHierarchy, MyPivotAxis)
+                            PivotAxes(0).PivotHierarchies.Add(wColumn)
                         End If
                         wColumnLevel = New PivotLevel(wCubeColumnLevel)
                         wColumn.PivotLevels.Add(wColumnLevel)
@@ -84,6 +85,7 @@ Partial Public Class PivotData
                         If wRow Is Nothing Then
                             wHierarchy = wCubeRowLevel.Hierarchy
                             wRow = New PivotHierarchy(wHierarchy, MyPivotAxis)
+                            PivotAxes(1).PivotHierarchies.Add(wRow)
                         End If
                         wRowLevel = New PivotLevel(wCubeRowLevel)
                         wRow.PivotLevels.Add(wRowLevel)
@@ -115,6 +117,7 @@ Partial Public Class PivotData
                             wHierarchy = wCubeNewColumnLevel.Hierarchy
                             ' MyPivotAxis is Undefined here, so the axis is given explicitly.
                             wNewColumn = New PivotHierarchy(wHierarchy, PivotAxisIndex.AxisIndexColumn)
+                            PivotAxes(0).PivotHierarchies.Add(wNewColumn)
                         End If
                         wNewColumnLevel = New PivotLevel(wCubeNewColumnLevel)
                         wNewColumn.PivotLevels.Add(wNewColumnLevel)
@@ -142,6 +145,7 @@ Partial Public Class PivotData
                         If wNewRow Is Nothing Then
                             wHierarchy = wCubeNewRowLevel.Hierarchy
                             wNewRow = New PivotHierarchy(wHierarchy, PivotAxisIndex.AxisIndexRow)
+                            PivotAxes(1).PivotHierarchies.Add(wNewRow)
                         End If
                         wNewRowLevel = New PivotLevel(wCubeNewRowLevel)
                         wNewRow.PivotLevels.Add(wNewRowLevel)
