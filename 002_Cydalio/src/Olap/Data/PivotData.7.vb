@@ -17,7 +17,7 @@ Partial Public Class PivotData
     ''' <param name="myWithMemberExpression">The with member statement that is required to add the member</param>
     Public Function GetInsertDimensionMdx(ByRef MyHierarchy As Hierarchy, ByVal MyMember As IPivotMember, ByRef MyHeirarchies As Cydalio.Common.Strings.CPStrings, ByVal MySet As String, ByVal myWithMemberExpression As String, Optional ByVal MyCheckNonEmptyOnColumn As Boolean = True, Optional ByVal MyCheckNonEmptyOnRow As Boolean = True) As String
         ' Every token is appended with a trailing "|" and the whole text passes through FormatMdx
-        ' only once, just before returning. Any exception leaves the text built so far as the
+        ' only once, just before returning. Any exception leaves an empty string as the
         ' result.
         Dim myMdx As String = ""
         Dim myDimensionProperties As String = ""
@@ -221,12 +221,12 @@ Partial Public Class PivotData
                     If Me.WhereClause <> "" Then
                         myWhereClause = Me.GetWhereClause(MyHierarchy)
                         ' The member's slice is joined with a comma only when the filter text is
-                        ' non-empty and does not already contain it. Otherwise it is appended
-                        ' bare.
+                        ' non-empty and does not already contain it. With empty filter text it is
+                        ' appended bare.
                         If myWhereClause <> "" AndAlso Not myWhereClause.Contains(MyMember.WhereClause) Then
                             myWhereClause &= " ,|"
                             myWhereClause &= MyMember.WhereClause
-                        Else
+                        ElseIf myWhereClause = "" Then
                             myWhereClause &= MyMember.WhereClause
                         End If
                         ' WHERE is emitted only when the combined filter text is non-empty.
@@ -381,7 +381,7 @@ Partial Public Class PivotData
 
                         ' Dimension properties of the existing row axis follow the rebuilt set,
                         ' before ON AXIS(1).
-                        myDimensionProperties &= Me.Axes(1).GetDimensionProperties(True)
+                        myDimensionProperties = Me.Axes(1).GetDimensionProperties(True)
                         If myDimensionProperties <> "" Then
                             myMdx &= "DIMENSION PROPERTIES|"
                             myMdx = myMdx & myDimensionProperties & "|"
@@ -409,7 +409,7 @@ Partial Public Class PivotData
                         If myWhereClause <> "" AndAlso Not myWhereClause.Contains(MyMember.WhereClause) Then
                             myWhereClause &= " ,|"
                             myWhereClause &= MyMember.WhereClause
-                        Else
+                        ElseIf myWhereClause = "" Then
                             myWhereClause &= MyMember.WhereClause
                         End If
                         If Me.WhereClause <> "" AndAlso myWhereClause <> "" Then
@@ -424,9 +424,9 @@ Partial Public Class PivotData
                     myMdx = FormatMdx(myMdx)
             End Select
         Catch ex As Exception
+            myMdx = ""
         End Try
-        ' After an exception the caller receives the partial, unformatted text. The caller cannot
-        ' tell it apart from a finished result.
+        ' After an exception the caller receives an empty string rather than a partial query.
         Return myMdx
     End Function
 

@@ -12,7 +12,7 @@ Namespace Olap.Data
         ''' <summary>
         ''' BUILDS THE QUERY TEXT WITH EVERY TOKEN FOLLOWED BY "|". THE NEW SET GOES ON AXIS(0) FOR
         ''' COLUMNS OR AXIS(1) FOR ROWS, AND THE OTHER AXIS IS COPIED UNCHANGED. ANY EXCEPTION IS
-        ''' CAUGHT, AND THE TEXT BUILT UP TO THAT POINT IS RETURNED.
+        ''' CAUGHT, AND AN EMPTY STRING IS RETURNED.
         ''' </summary>
         Public Function GetAddDimensionMdx(ByRef MyHierarchy As Hierarchy, ByVal MySet As String, ByVal MyWithMemberExpression As String, ByVal MyIndex As PivotAxisIndex, Optional ByVal MyNonEmptyOnRow As Boolean = False, Optional ByVal MyDimensionPosition As Int32 = 1) As String
 
@@ -345,6 +345,7 @@ Namespace Olap.Data
                 End Select
 
             Catch ex As Exception
+                _MDX = ""
             End Try
 
             Return _MDX

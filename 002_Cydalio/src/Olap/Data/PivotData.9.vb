@@ -12,8 +12,8 @@ Namespace Olap.Data
         ''' <summary>
         ''' Builds pipe-separated query tokens for both axes and stores the result in CellSet. An
         ''' empty CellSet means a fresh query with SELECT, ON AXIS and WHERE tokens. Otherwise each
-        ''' axis is wrapped in a CrossJoin. Any exception is swallowed, so the return value is empty
-        ''' if the first pass fails, or what the last completed pass produced.
+        ''' axis is wrapped in a CrossJoin. Any exception is swallowed, and the return value is then
+        ''' empty.
         ''' </summary>
         Public Function GetAddDimensionMdx(ByRef MyHierarchy As Hierarchy, ByVal MyMember As IPivotMember, ByVal MySet As String, ByVal MyWithMemberExpression As String, Optional ByVal MyNonEmptyOnRow As Boolean = False, Optional ByVal MyDimensionPosition As Integer = 1) As String
 
@@ -279,6 +279,7 @@ Namespace Olap.Data
                 Next
 
             Catch ex As Exception
+                Mdx = ""
             End Try
 
             Return Mdx
