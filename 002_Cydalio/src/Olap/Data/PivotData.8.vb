@@ -319,7 +319,9 @@ Namespace Olap.Data
                             _MDX &= "ON AXIS(1)|"
 
                         Else
-                            _MDX &= ",|"
+                            If Me.PivotAxes.Count > 0 Then
+                                _MDX &= ",|"
+                            End If
                             If MyNonEmptyOnRow Then
                                 _MDX &= "NON EMPTY|"
                             End If
