@@ -179,7 +179,7 @@ Namespace Olap.Data
                     Else
                         HasCrossJoin = Me.AxisSets(1).Count > 1
                         If FirstIteration Then
-                            Temp = Temp & "ON AXIS(1)|"
+                            Temp = Temp & ",|"
                         Else
                             Temp = Temp & "CrossJoin|(|"
                         End If
@@ -252,22 +252,21 @@ Namespace Olap.Data
                     End If
 
                     If IsRow = 0 Then
+                        Mdx = Temp
+                        ' Saved so the column pass can append to it.
+                        Me.CellSet = Mdx
+                        Temp = ""
+                    Else
                         'Where Clause
                         If AddBackOnPage Then
                             If FirstIteration Then
                                 If WhereClause <> "" Then
                                     ' The filter is appended once, only on a first-pass plain add
                                     ' with a non-empty clause.
-                                    Temp = Temp & "WHERE|( " & WhereClause & " )"
+                                    Temp = Temp & "WHERE|( " & WhereClause & " )|"
                                 End If
                             End If
                         End If
-
-
-                        Mdx = Temp
-                        ' Saved so the column pass can append to it.
-                        Me.CellSet = Mdx
-                    Else
 
                         Mdx = Me.CellSet & Temp
 
