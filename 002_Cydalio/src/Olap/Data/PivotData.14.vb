@@ -10,8 +10,7 @@ Namespace Olap.Data
         ''' Builds an MDX statement whose tokens are joined with "|" markers, and CleanMdx then
         ''' turns the whole text into the final query. Only the axis named by MyPivotAxis is wrapped
         ''' in Extract, which limits its tuples to the hierarchies in MyHeirarchies. If anything
-        ''' throws, the text built so far is returned without CleanMdx, and an unmatched axis gives
-        ''' "".
+        ''' throws, or the axis is unmatched, "" is returned.
         ''' </summary>
         Public Function GetMdx(ByRef MyHeirarchies As CPStrings, ByVal MyFilter As String, ByVal MyPivotAxis As PivotAxisIndex) As String
             Dim Index As Integer
@@ -81,7 +80,7 @@ Namespace Olap.Data
                         End If
                         MyMdx = MyMdx & "SELECT|"
                         MyMdx = MyMdx & PivotAxes(0).Mdx & "|"
-                        MyMdx = MyMdx & "ON AXIS(0)"
+                        MyMdx = MyMdx & "ON AXIS(0)|"
                         If PivotAxes.Count > 1 Then
                             MyMdx = MyMdx & ",|"
                             ' On rows, NON EMPTY is placed only when a second axis exists, because
@@ -123,6 +122,7 @@ Namespace Olap.Data
                         MyMdx = Cydalio.Common.Constants.CommonRoutines.FormatMdxSyntax(MyMdx)
                 End Select
             Catch ex As Exception
+                MyMdx = ""
             End Try
             Return MyMdx
         End Function

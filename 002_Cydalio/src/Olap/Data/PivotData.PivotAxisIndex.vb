@@ -12,8 +12,8 @@ Namespace Olap.Data
             Dim HeirarchyList As String = ""
             Dim Ndx As Integer
 
-            ' Any exception is swallowed, and the text built so far is returned without
-            ' formatting. For example, Rows with no pivot axes gives "SELECT|".
+            ' Any exception is swallowed, and an empty string is returned. For example,
+            ' Rows with no pivot axes gives "".
             Try
                 Select Case MyPivotAxis
 
@@ -87,9 +87,8 @@ Namespace Olap.Data
                         ' Axis 0 is read without a count check, so Rows needs at least one pivot
                         ' axis.
                         MDX &= PivotAxes(0).NoDimensionPropertiesString & "|"
-                        ' No trailing separator here. The comma below supplies the break when a
-                        ' second axis follows.
-                        MDX &= "ON AXIS(0)"
+                        ' The trailing separator keeps the next token on its own line.
+                        MDX &= "ON AXIS(0)|"
                         If PivotAxes.Count > 1 Then
                             MDX &= ",|"
                             ' NON EMPTY applies only to the extracted row axis.
@@ -125,6 +124,7 @@ Namespace Olap.Data
 
                 End Select
             Catch ex As Exception
+                MDX = ""
             End Try
 
             Return MDX
