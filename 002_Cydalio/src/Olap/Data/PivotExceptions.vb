@@ -18,7 +18,7 @@ Public Class PivotExceptions
             Return Me.Count - 1
         Else
 
-            Return IndexOf(MyCategory)
+            Return IndexOf(Me.Item(MyCategory.MeasureName, MyCategory.Name))
 
         End If
 
