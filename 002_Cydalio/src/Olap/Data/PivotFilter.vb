@@ -30,6 +30,7 @@ Public Class PivotFilter
         MyNew.mvarLevel = mvarLevel
         MyNew.mvarIsUserDefined = mvarIsUserDefined
         MyNew.mvarMemberKey = mvarMemberKey
+        MyNew.mvarIsCalculated = mvarIsCalculated
         Return MyNew
     End Function
 
