@@ -18,7 +18,7 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 i = Me.Count - 1
             Else
-                i = MyBase.IndexOf(MyCategory)
+                i = MyBase.FindIndex(Function(f) f.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
             End If
             Return i
         End Function
@@ -36,7 +36,7 @@ Namespace Olap.Data
                     Me.Insert(Me.Count, MyCategory)
                     i = Me.Count - 1
                 Else
-                    i = MyBase.IndexOf(MyCategory)
+                    i = MyBase.FindIndex(Function(f) f.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
                 End If
             Else
                 Me.Insert(Me.Count, MyCategory)
@@ -59,7 +59,7 @@ Namespace Olap.Data
                     Me.Insert(Me.Count, MyCategory)
                     i = Me.Count - 1
                 Else
-                    i = MyBase.IndexOf(MyCategory)
+                    i = MyBase.FindIndex(Function(f) f.Dimension.UniqueName.Equals(MyCategory.Dimension.UniqueName) AndAlso f.MemberKey.ToUpper.Equals(MyCategory.MemberKey.ToUpper))
                 End If
             Else
                 Me.Insert(Me.Count, MyCategory)
