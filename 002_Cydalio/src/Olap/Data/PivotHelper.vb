@@ -125,9 +125,12 @@ Namespace Olap.Data
         MyCellPropertiesClause = CommonRoutines.AppendLeadingSpaces(MyCellPropertiesClause)
 
         If MyWherePosition > 0 Then
-          ' WHERE runs to the end of the text, so a CELL PROPERTIES clause after it is kept inside
-          ' WhereClause as well.
-          MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          ' WHERE runs up to a CELL PROPERTIES clause that follows it, else to the end of the text.
+          If MyCellPropertiesPosition > MyWherePosition Then
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE"), MyCellPropertiesPosition - MyWherePosition - Len("WHERE")))
+          Else
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          End If
         Else
           MyWhereClause = ""
         End If
@@ -192,7 +195,7 @@ Namespace Olap.Data
           ' pieces keep any leading comma and lose it in the cleanup loop below.
           If MyAxisCount > 1 Then
             MyCommaPosition = InStr(1, Trim(Mid(MySelectClause, MyStartPosition + 1, MyEndPosition - MyStartPosition)), ",", CompareMethod.Text)
-            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition))
+            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition - MyCommaPosition))
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripLeadingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripTrailingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
           Else
@@ -364,7 +367,7 @@ Namespace Olap.Data
             MyFromText = Replace(MyFromText, vbCr, " ", 1, -1, CompareMethod.Binary)
             MyFromText = Replace(MyFromText, vbLf, " ", 1, -1, CompareMethod.Binary)
             MyFromText = MyFromText.Trim()
-            If InStr(MyFromText, "(", CompareMethod.Binary) = 1 AndAlso InStrRev(MyFromText, ")", -1, CompareMethod.Binary) = 1 Then
+            If InStr(MyFromText, "(", CompareMethod.Binary) = 1 AndAlso InStrRev(MyFromText, ")", -1, CompareMethod.Binary) = Len(MyFromText) AndAlso CommonRoutines.FindMDXTokenPosition(MyFromText, "WHERE", 1, True, True) = 0 Then
               MySearchWhere = False
             End If
           End If
@@ -400,7 +403,11 @@ Namespace Olap.Data
         MyCellPropertiesClause = CommonRoutines.AppendLeadingSpaces(MyCellPropertiesClause)
 
         If MyWherePosition > 0 Then
-          MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          If MyCellPropertiesPosition > MyWherePosition Then
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE"), MyCellPropertiesPosition - MyWherePosition - Len("WHERE")))
+          Else
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          End If
         Else
           MyWhereClause = ""
         End If
@@ -452,7 +459,7 @@ Namespace Olap.Data
           ReDim Preserve MyAxisStrings(MyAxisCount)
           If MyAxisCount > 1 Then
             MyCommaPosition = InStr(1, Trim(Mid(MySelectClause, MyStartPosition + 1, MyEndPosition - MyStartPosition)), ",", CompareMethod.Text)
-            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition))
+            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition - MyCommaPosition))
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripLeadingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripTrailingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
           Else
@@ -605,7 +612,7 @@ Namespace Olap.Data
             MyFromText = Replace(MyFromText, vbCr, " ", 1, -1, CompareMethod.Binary)
             MyFromText = Replace(MyFromText, vbLf, " ", 1, -1, CompareMethod.Binary)
             MyFromText = MyFromText.Trim()
-            If InStr(MyFromText, "(", CompareMethod.Binary) = 1 AndAlso InStrRev(MyFromText, ")", -1, CompareMethod.Binary) = 1 Then
+            If InStr(MyFromText, "(", CompareMethod.Binary) = 1 AndAlso InStrRev(MyFromText, ")", -1, CompareMethod.Binary) = Len(MyFromText) AndAlso CommonRoutines.FindMDXTokenPosition(MyFromText, "WHERE", 1, True, True) = 0 Then
               MySearchWhere = False
             End If
           End If
@@ -639,7 +646,11 @@ Namespace Olap.Data
         MyCellPropertiesClause = CommonRoutines.AppendLeadingSpaces(MyCellPropertiesClause)
 
         If MyWherePosition > 0 Then
-          MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          If MyCellPropertiesPosition > MyWherePosition Then
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE"), MyCellPropertiesPosition - MyWherePosition - Len("WHERE")))
+          Else
+            MyWhereClause = Trim(Mid(MyMdxCommand, MyWherePosition + Len("WHERE") + 1))
+          End If
         Else
           MyWhereClause = String.Empty
         End If
@@ -691,7 +702,7 @@ Namespace Olap.Data
           ReDim Preserve MyAxisStrings(MyAxisCount)
           If MyAxisCount > 1 Then
             MyCommaPosition = InStr(1, Trim(Mid(MySelectClause, MyStartPosition + 1, MyEndPosition - MyStartPosition)), ",", CompareMethod.Text)
-            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition))
+            MyAxisStrings(MyAxisCount) = Trim(Mid(MySelectClause, MyStartPosition + MyCommaPosition + 1, MyEndPosition - MyStartPosition - MyCommaPosition))
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripLeadingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
             MyAxisStrings(MyAxisCount) = CommonRoutines.StripTrailingTokens(MyAxisStrings(MyAxisCount), vbCrLf)
           Else
