@@ -11,7 +11,7 @@ Namespace OlapParser
                 MyBase.Insert(Count, MyCategory)
                 Return Count - 1
             Else
-                Return MyBase.IndexOf(MyCategory)
+                Return MyBase.IndexOf(Me(MyCategory.ParserHierarchy.UniqueName, MyCategory.UniqueName))
             End If
         End Function
         ''' <summary>

@@ -72,7 +72,7 @@ Namespace Olap.Data
             ' on the list
             If Not noItem Then
 
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.ColumnName))
 
             End If
 

@@ -14,9 +14,8 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 Return (Me.Count - 1)
             End If
-            ' When the key already exists, the index comes from IndexOf on the passed object, not
-            ' from the entry that matched the key.
-            Return Me.IndexOf(MyCategory)
+            ' When the key already exists, the index is that of the entry that matched the key.
+            Return Me.IndexOf(Me.Item(MyCategory.UN))
         End Function
         Public Overloads Function Add(ByVal MyCategory As StaticHierarchy, ByVal MyCheck As Boolean) As Integer
             ' With MyCheck False, the key check is skipped and entries with the same key can be
@@ -32,7 +31,7 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             End If
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.UN))
         End Function
         Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean
             Dim _Found As Boolean
@@ -67,9 +66,9 @@ Namespace Olap.Data
         Public Function Clone() As StaticHierarchies
             Dim MyNewList As New StaticHierarchies
             For Each MyItem As StaticHierarchy In Me
-                ' Copies go through the checked Add, so entries sharing a key keep only the first
-                ' one in the copy.
-                MyNewList.Add(MyItem.Clone)
+                ' Copies go through Add without the key check, so the copy keeps every entry in
+                ' the same order, entries sharing a key included.
+                MyNewList.Add(MyItem.Clone, False)
             Next
             Return MyNewList
         End Function

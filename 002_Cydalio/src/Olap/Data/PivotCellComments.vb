@@ -14,7 +14,7 @@ Public Class PivotCellComments
             ' Insert at Count appends, so with 3 comments the new one gets index 3.
             newId = Me.Count - 1
         Else
-            newId = Me.IndexOf(MyCategory)
+            newId = Me.IndexOf(Me(MyCategory))
         End If
 
         Return newId

@@ -9,9 +9,9 @@ Public Class PivotCellNotes
             Me.Insert(Me.Count, MyCategory)
             Return Me.Count - 1
         Else
-            ' A note already at this position is not added again; the result then comes from
-            ' IndexOf on the note passed in, not a search by row and column.
-            Return Me.IndexOf(MyCategory)
+            ' A note already at this position is not added again; the result is the index of
+            ' the listed note with the same row and column.
+            Return Me.IndexOf(Me.Item(MyCategory))
         End If
     End Function
 

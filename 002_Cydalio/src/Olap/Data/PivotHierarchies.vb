@@ -14,9 +14,8 @@ Namespace Olap.Data
                 ' Appended at the end, so with 3 items already listed this returns 3.
                 MyIndex = Me.Count() - 1
             Else
-                ' IndexOf looks for this object, not its unique name, so the result is -1 unless
-                ' this very object is already listed.
-                MyIndex = Me.IndexOf(MyCategory)
+                ' Returns the index of the first listed hierarchy with this unique name.
+                MyIndex = Me.IndexOf(Me.Item(MyCategory.Hierarchy.UniqueName))
             End If
             Return MyIndex
         End Function
@@ -32,7 +31,7 @@ Namespace Olap.Data
                     Me.Insert(Me.Count, MyCategory)
                     MyIndex = Me.Count() - 1
                 Else
-                    MyIndex = Me.IndexOf(MyCategory)
+                    MyIndex = Me.IndexOf(Me.Item(MyCategory.Hierarchy.UniqueName))
                 End If
             Else
                 ' With MyCheck False no name check is made, so duplicates can be listed and Item
@@ -90,9 +89,9 @@ Namespace Olap.Data
             Dim myType As PivotHierarchies
             myType = New PivotHierarchies
             For Each FType In Me
-                ' Goes through Add with the duplicate check, so a copy keeps only the first item
-                ' for each unique name, even when the source holds duplicates.
-                myType.Add(FType.Clone)
+                ' Goes through Add without the duplicate check, so the copy keeps every item
+                ' in the same order, duplicates included.
+                myType.Add(FType.Clone, False)
             Next
             Clone = myType
         End Function

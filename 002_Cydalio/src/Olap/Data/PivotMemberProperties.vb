@@ -8,7 +8,7 @@ Namespace Olap.Data
 
         ''' <summary>
         ''' A key already present, ignoring case, leaves the list unchanged, and the position
-        ''' returned then comes from IndexOf on the passed object, not from the key match.
+        ''' returned is that of the listed item with that key.
         ''' </summary>
         Public Overloads Function Add(ByVal MyCategory As PivotMemberProperty) As Integer
             Dim MyCheck As Boolean
@@ -17,7 +17,7 @@ Namespace Olap.Data
                 Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
         End Function
 

@@ -78,7 +78,7 @@ Namespace Olap.Data
                 Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Key))
             End If
         End Function
 
@@ -94,7 +94,7 @@ Namespace Olap.Data
                     Insert(Me.Count, MyCategory)
                     Return Me.Count - 1
                 Else
-                    Return Me.IndexOf(MyCategory)
+                    Return Me.IndexOf(Me.Item(MyCategory.Key))
                 End If
             Else
                 Insert(Me.Count, MyCategory)

@@ -141,8 +141,8 @@ Namespace Olap.Data
         End Sub
 
         ''' <summary>
-        ''' An item whose name already exists is not added. IndexOf matches by reference, so a
-        ''' different instance with an existing name returns -1.
+        ''' An item whose name already exists is not added; the index of the listed item with that
+        ''' name is returned.
         ''' </summary>
         Overloads Function Add(ByVal MyCategory As PivotProperty) As Integer
             Dim iIndex As Integer
@@ -151,7 +151,7 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 iIndex = Me.Count - 1
             Else
-                iIndex = Me.IndexOf(MyCategory)
+                iIndex = Me.IndexOf(Me.Item(MyCategory.Name))
             End If
 
             Return iIndex
@@ -168,7 +168,7 @@ Namespace Olap.Data
                     Me.Insert(Me.Count, MyCategory)
                     iIndex = Me.Count - 1
                 Else
-                    iIndex = Me.IndexOf(MyCategory)
+                    iIndex = Me.IndexOf(Me.Item(MyCategory.Name))
                 End If
             Else
                 Me.Insert(Me.Count, MyCategory)

@@ -23,9 +23,9 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 index = (Me.Count - 1)
             Else
-                ' A duplicate is not added; the index returned is wherever IndexOf finds the
-                ' object passed in.
-                index = Me.IndexOf(MyCategory)
+                ' A duplicate is not added; the index returned is that of the listed segment with
+                ' this measure and name.
+                index = Me.IndexOf(Me(MyCategory.MeasureName, MyCategory.Name))
             End If
             Return index
         End Function

@@ -15,7 +15,7 @@ Namespace Olap.Data
                 Add = MyBase.Count - 1
 
             Else
-                Add = MyBase.IndexOf(MyCategory)
+                Add = MyBase.IndexOf(Me(MyCategory.UN))
 
 
             End If
@@ -39,7 +39,7 @@ Namespace Olap.Data
                 Me.Insert(Count, MyCategory)
                 Add = MyBase.Count - 1
             Else
-                Add = Me.IndexOf(MyCategory)
+                Add = Me.IndexOf(Me(MyCategory.UN))
 
 
             End If
