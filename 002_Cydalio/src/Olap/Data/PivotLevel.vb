@@ -41,19 +41,41 @@ Namespace Olap.Data
 			Dim IsAssigned As Boolean
 
 			' The Connectors level and the axis are shared with the copy. Only the Parent and
-			' Child chains are cloned, each by its own recursive Clone.
+			' Child chains are cloned, each by a recursive copy that links back to the level it came from.
 			NewOlapLevel = New PivotLevel(Me.mvarLevel, Me.mvarTableAxis)
 			NewOlapLevel.MemberCount = Me.mvarMemberCount
 			NewOlapLevel.Index = Me.mvarIndex
 
 			IsAssigned = Not Me.mvarParent Is Nothing
 			If IsAssigned Then
-				NewOlapLevel.Parent = Me.mvarParent.Clone()
+				NewOlapLevel.Parent = Me.mvarParent.CloneFrom(Me, NewOlapLevel)
 			End If
 
 			IsAssigned = Not Me.mvarChild Is Nothing
 			If IsAssigned Then
-				NewOlapLevel.Child = Me.mvarChild.Clone()
+				NewOlapLevel.Child = Me.mvarChild.CloneFrom(Me, NewOlapLevel)
+			End If
+
+			Return NewOlapLevel
+
+		End Function
+
+		Private Function CloneFrom(MyFrom As PivotLevel, MyFromCopy As PivotLevel) As PivotLevel
+
+			Dim NewOlapLevel As New PivotLevel(Me.mvarLevel, Me.mvarTableAxis)
+			NewOlapLevel.MemberCount = Me.mvarMemberCount
+			NewOlapLevel.Index = Me.mvarIndex
+
+			If Me.mvarParent Is MyFrom Then
+				NewOlapLevel.Parent = MyFromCopy
+			ElseIf Not Me.mvarParent Is Nothing Then
+				NewOlapLevel.Parent = Me.mvarParent.CloneFrom(Me, NewOlapLevel)
+			End If
+
+			If Me.mvarChild Is MyFrom Then
+				NewOlapLevel.Child = MyFromCopy
+			ElseIf Not Me.mvarChild Is Nothing Then
+				NewOlapLevel.Child = Me.mvarChild.CloneFrom(Me, NewOlapLevel)
 			End If
 
 			Return NewOlapLevel
