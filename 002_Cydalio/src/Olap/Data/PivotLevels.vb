@@ -14,9 +14,8 @@ Public Class PivotLevels
             Me.Insert(MyBase.Count, MyCategory)
             myindex = MyBase.Count - 1
         Else
-            ' IndexOf matches by PivotLevel equality, not by unique name, so this returns -1
-            ' unless an equal item is already in the list.
-            myindex = Me.IndexOf(MyCategory)
+            ' Returns the index of the existing level with the same unique name, regardless of case.
+            myindex = Me.FindIndex(Function(x) x.Level.UniqueName.ToUpper.Equals(MyCategory.Level.UniqueName.ToUpper))
         End If
         Return myindex
     End Function
@@ -31,7 +30,7 @@ Public Class PivotLevels
                 Me.Insert(MyBase.Count, MyCategory)
                 myindex = MyBase.Count - 1
             Else
-                myindex = Me.IndexOf(MyCategory)
+                myindex = Me.FindIndex(Function(x) x.Level.UniqueName.ToUpper.Equals(MyCategory.Level.UniqueName.ToUpper))
             End If
         Else
             ' With MyCheck False, levels sharing a unique name are appended without any check.
@@ -112,9 +111,8 @@ Public Class PivotLevels
         Dim old_PivotLevel As PivotLevel
 
         For Each old_PivotLevel In Me
-            ' Add drops any level whose unique name is already in the copy, so same-named entries
-            ' added with MyCheck False appear only once in the clone.
-            newlist.Add(old_PivotLevel.Clone)
+            ' Add without the check keeps same-named entries, so the clone matches the original.
+            newlist.Add(old_PivotLevel.Clone, False)
         Next
 
         Return newlist
