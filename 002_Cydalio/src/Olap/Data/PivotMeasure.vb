@@ -447,11 +447,10 @@ Namespace Olap.Data
                 mvarMaxValue = MyCellValue
             End If
             mvarTotalSum += MyCellValue
-            ' The count is already at least 1 here. The average is recomputed only while the
-            ' running sum is non-zero. For example, values 4 and 6 give sum 10, count 2 and
-            ' average 5. A later value that brings the sum to 0 leaves the average at its previous
-            ' value.
-            If mvarCellCount > 0 AndAlso mvarTotalSum <> 0 Then
+            ' The count is already at least 1 here. The average is recomputed on every call.
+            ' For example, values 4 and 6 give sum 10, count 2 and
+            ' average 5. A later value that brings the sum to 0 gives an average of 0.
+            If mvarCellCount > 0 Then
                 mvarAverageValue = mvarTotalSum / mvarCellCount
             End If
             Return mvarCellCount
