@@ -15,9 +15,8 @@ Public Class PivotMeasures
             Insert(Count, MyCategory)
             Index = Count - 1
         Else
-            ' On a duplicate name this looks up the passed object itself, not the stored item with
-            ' that name.
-            Index = IndexOf(MyCategory)
+            ' On a duplicate name this returns the index of the stored item with that name.
+            Index = IndexOf(Item(MyCategory.Name))
         End If
         Return Index
     End Function
