@@ -82,8 +82,8 @@ Public Class PivotMemberProperty
                     End If
 
                     ' Each level adds "IIf|(|<level test>,|<property>", and entries are joined by
-                    ' commas. Only the last entry gets the fallback value and the closing ")|"
-                    ' after the loop.
+                    ' commas. Only the last entry gets the fallback value, and every entry gets its
+                    ' closing ")|" after the loop.
                     MyExpression &= "IIf|"
                     MyExpression &= "(|"
 
@@ -143,6 +143,11 @@ Public Class PivotMemberProperty
             ' Example for hierarchy [Geo], level City and property Pop:
             ' IIf|(|[Geo].CurrentMember.Level.Name="City",|[Geo].CurrentMember.Properties("Pop"),NULL|)|
             MyExpression &= ")|"
+            If Me.PivotMember.Level.Hierarchy.IsParentChildHierarchy Then
+                For i = 1 To Me.PivotMember.Level.Hierarchy.Levels.Count - 1
+                    MyExpression &= ")|"
+                Next
+            End If
 
             MyMeasure.OlapProperties.SetProperty("IsDefaultMember", GetType(Boolean), False)
             MyMeasure.OlapProperties.SetProperty("Expression", GetType(String), MyExpression)
