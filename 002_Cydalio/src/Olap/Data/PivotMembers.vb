@@ -23,8 +23,8 @@ Public Class PivotMembers
             Me.Insert(Count, MyCategory)
             Return Count - 1
         Else
-            MyCategory.Occurences = MyCategory.Occurences + 1
-            Dim index As Integer = IndexOf(MyCategory)
+            Dim index As Integer = IndexOf(Me.Item(MyCategory.UniqueName))
+            Me.Item(index).Occurences = Me.Item(index).Occurences + 1
             Return index
         End If
     End Function
