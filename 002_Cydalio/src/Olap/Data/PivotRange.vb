@@ -198,6 +198,7 @@ Public Class PivotRange
         ' clone and this range.
         poNewPivotRange.mvarTag = mvarTag
         poNewPivotRange.mvarCaption = mvarCaption
+        poNewPivotRange.mvarImage = mvarImage
         
         Return poNewPivotRange
     End Function
