@@ -254,7 +254,7 @@ Namespace Olap.Data
 
                         If MyRow <= mycat.RowTo Then
 
-                            If mycat.ColumnFrom = MyCol Then
+                            If mycat.ColumnFrom = MyCol AndAlso mycat.Caption.Equals(MyCaption) Then
 
                                 Return mycat
 
@@ -1314,15 +1314,16 @@ Namespace Olap.Data
 
                                 ' Ranges after the removed row move up only when MyAdjust is True.
                                 ' With MyIndex 3, a range at rows 5..6 becomes 4..5.
-                                exrow = (myr.RowFrom > MyIndex AndAlso MyAdjust)
+                                Dim myc As PivotRange = CType(myr.Clone, PivotRange)
+                                exrow = (myc.RowFrom > MyIndex AndAlso MyAdjust)
                                 If exrow Then
 
-                                    myr.RowFrom -= 1
-                                    myr.RowTo -= 1
+                                    myc.RowFrom -= 1
+                                    myc.RowTo -= 1
 
                                 End If
 
-                                myresult.Add(myr.Clone)
+                                myresult.Add(myc)
 
                             End If
 
@@ -1341,15 +1342,16 @@ Namespace Olap.Data
 
                                 ' With MyAdjust True and MyIndex 2, a range at columns 4..5
                                 ' becomes 3..4.
-                                exrow = (myr.ColumnFrom > MyIndex AndAlso MyAdjust)
+                                Dim myc As PivotRange = CType(myr.Clone, PivotRange)
+                                exrow = (myc.ColumnFrom > MyIndex AndAlso MyAdjust)
                                 If exrow Then
 
-                                    myr.ColumnFrom -= 1
-                                    myr.ColumnTo -= 1
+                                    myc.ColumnFrom -= 1
+                                    myc.ColumnTo -= 1
 
                                 End If
 
-                                myresult.Add(myr.Clone)
+                                myresult.Add(myc)
 
                             End If
 
