@@ -153,6 +153,7 @@ Namespace Olap.Data
                      If blnFound Then
                         Parts(i) = Parts(i).Replace("BackColor2:", "")
                         Parts(i) = Parts(i).Replace(";", "")
+                        Me.Value = Parts(i)
                      End If
                   End If
                Next
