@@ -121,7 +121,7 @@ NoItem:
             ' An empty list still yields a new empty collection, never Nothing.
             If Me.Count <= 0 Then Return MyStyleTemp
             For Each MyStyle In Me
-                MyStyleTemp.Add(MyStyle.Clone)
+                MyStyleTemp.Add(MyStyle.Clone, False)
             Next
         End With
 
