@@ -20,7 +20,7 @@ Public Class PivotStyles
             Insert(Me.Count, MyCategory)
             intIndex = Me.Count - 1
         Else
-            intIndex = Me.IndexOf(MyCategory)
+            intIndex = Me.IndexOf(Me(MyCategory.Name))
         End If
         Return intIndex
     End Function
@@ -38,7 +38,7 @@ Public Class PivotStyles
                 Insert(Me.Count, MyCategory)
                 intIndex = Me.Count - 1
             Else
-                intIndex = Me.IndexOf(MyCategory)
+                intIndex = Me.IndexOf(Me(MyCategory.Name))
             End If
         Else
             Insert(Me.Count, MyCategory)

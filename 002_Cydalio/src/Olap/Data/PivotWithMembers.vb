@@ -13,7 +13,7 @@ Namespace Olap.Data
 				Me.Insert(Me.Count, MyCategory)
 				MyIndex = Me.Count - 1
 			Else
-				MyIndex = Me.IndexOf(MyCategory)
+				MyIndex = Me.IndexOf(Me.Item(MyCategory.UniqueName))
 			End If
 			Return MyIndex
 		End Function
@@ -33,7 +33,7 @@ Namespace Olap.Data
 					Me.Insert(Me.Count, MyCategory)
 					MyIndex = Me.Count - 1
 				Else
-					MyIndex = Me.IndexOf(MyCategory)
+					MyIndex = Me.IndexOf(Me.Item(MyCategory.UniqueName))
 				End If
 			End If
 			Return MyIndex
