@@ -46,27 +46,27 @@ Public Class SegmentationTabTests
         RibbonItem("RSBSegmentation3Selected").PerformClick()
 
         Dim MyTable As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableDefault
-        Assert.Equal({"A Bikes 92100", "B Accessories 1821", "C Clothing 1250"}, Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) MyTable(r, 1) & " " & MyTable(r, 2) & " " & MyTable(r, 3)).ToArray())
+        Assert.Equal({"A Bikes 92100", "C Accessories 1821", "C Clothing 1250"}, Enumerable.Range(1, MyTable.Rows.Count - 1).Select(Function(r) MyTable(r, 1) & " " & MyTable(r, 2) & " " & MyTable(r, 3)).ToArray())
         Assert.Equal(3, mvarWindow.SegmentationExplorer.SimulationSource.Segmentation.SegmentationCells.Count)
-        ' The segmentation's own panel draws its segments, each beside its member: three rows of a segment and a category.
+        ' The segmentation's own panel draws its segments, each beside its member: a row of segment A (Bikes) and one of segment C (Accessories, Clothing); B, between the 30% and 80% cuts, has no member.
         Dim MyContainer As SAContainer = FindAll(Of SAContainer)(mvarWindow.SegmentationControl).Single()
         Using MyImage As New Drawing.Bitmap(MyContainer.Width, MyContainer.Height)
             MyContainer.DrawToBitmap(MyImage, New Drawing.Rectangle(0, 0, MyImage.Width, MyImage.Height))
             Dim MyBoxes As Func(Of Integer, Drawing.Color, Integer) = Function(x, MyColor) Enumerable.Range(1, MyImage.Height - 1).Count(Function(y) MyImage.GetPixel(x, y).ToArgb() = MyColor.ToArgb() AndAlso MyImage.GetPixel(x, y - 1).ToArgb() <> MyColor.ToArgb())
-            Assert.Equal({3, 3}, {MyBoxes(10, Drawing.Color.Gold), MyBoxes(178, Drawing.Color.LightSteelBlue)})
+            Assert.Equal({2, 2}, {MyBoxes(10, Drawing.Color.Gold), MyBoxes(178, Drawing.Color.LightSteelBlue)})
         End Using
         RibbonItem("RTBSegmentation3TypeMembers").PerformClick()
         Dim MyMembers As SegmentationTableSource = mvarWindow.SegmentationExplorer.SegmentationTableExpected
         Assert.Equal({"A", "B", "C"}, Enumerable.Range(1, MyMembers.Rows.Count - 1).Select(Function(r) CStr(MyMembers(r, 1))).ToArray())
 
         RibbonItem("RBSEGConnectToSheetsDefault").PerformClick()
-        Assert.Equal({"A Segment", "B Segment", "C Segment"}, mvarWindow.CurrentDocument.CVReportSheets.Cast(Of Control)().Select(Function(s) s.Text).ToArray())
+        Assert.Equal({"A Segment", "C Segment"}, mvarWindow.CurrentDocument.CVReportSheets.Cast(Of Control)().Select(Function(s) s.Text).ToArray())
         CType(CType(MySegmentationDocument, Control).Parent, C1.Win.C1Command.C1DockingTab).SelectedTab = CType(MySegmentationDocument, C1.Win.C1Command.C1DockingTabPage)
         RibbonItem("RBSEGConnectToDashboardDefault").PerformClick()
         Wait()
         Dim MyPanels As Cydalio.Win.Controls.SmartPanel() = FindAll(Of Cydalio.Win.Controls.SmartPanel)(CType(mvarWindow.CurrentDocument, Control)).ToArray()
-        Assert.Equal({"A Segment", "B Segment", "C Segment", "All Segments"}, MyPanels.Select(Function(p) p.Name).ToArray())
-        Assert.Equal(3, CType(MyPanels(3).Controls(0), Cydalio.Win.OLAP.PivotTable).Rows.Count - CType(MyPanels(3).Controls(0), Cydalio.Win.OLAP.PivotTable).Rows.Fixed)
+        Assert.Equal({"A Segment", "C Segment", "All Segments"}, MyPanels.Select(Function(p) p.Name).ToArray())
+        Assert.Equal(3, CType(MyPanels(2).Controls(0), Cydalio.Win.OLAP.PivotTable).Rows.Count - CType(MyPanels(2).Controls(0), Cydalio.Win.OLAP.PivotTable).Rows.Fixed)
     End Sub
 
 End Class

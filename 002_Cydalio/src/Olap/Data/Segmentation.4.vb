@@ -21,6 +21,7 @@ Partial Public Class Segmentation
 
         Dim myFoundSensitivity As Double = 0.0
         Dim i As Int32 = 0
+        Dim myWarningFound As Boolean = False
 
         ' Cells are counted in the order Cells yields them, so the group sizes depend on that
         ' order.
@@ -42,8 +43,9 @@ Partial Public Class Segmentation
             ' This check must follow the fail check, because the warning group is FoundFail and
             ' FailSensitivity subtracted from the 80% cut. In the same example cell 2 brings the
             ' total to 80, so FoundWarning is 2 - 1 = 1 and WarningSensitivity is 80 - 50 = 30.
-            If Me.SegementationSummary.WarningSensitivity = 0 Then
+            If Not myWarningFound Then
                 If myFoundSensitivity >= 0.8 * Me.SegementationSummary.FoundSensitivity Then
+                    myWarningFound = True
                     Me.SegementationSummary.FoundWarning = i - Me.SegementationSummary.FoundFail
                     Me.SegementationSummary.WarningSensitivity = myFoundSensitivity - Me.SegementationSummary.FailSensitivity
                 End If
