@@ -45,14 +45,19 @@ Namespace Olap.Data
                     mvarExpectedSimulation.SegmentNumber_B = CInt(Me.SegementationSimulation.SegmentNumber_B * 0.01 * Me.SegmentationCells.Count)
 
                     ' A small percentage over few items can round to 0, for example 5 percent of 8
-                    ' items is 0.4. Raising the count to 1 keeps this class from being empty. This
-                    ' applies to every class but the last.
+                    ' items is 0.4. Raising the count to 1 keeps this class from being empty while
+                    ' items remain for it. This applies to every class but the last.
                     If mvarExpectedSimulation.SegmentNumber_A = 0 Then
                         mvarExpectedSimulation.SegmentNumber_A = 1
                     End If
                     If mvarExpectedSimulation.SegmentNumber_B = 0 Then
                         mvarExpectedSimulation.SegmentNumber_B = 1
                     End If
+
+                    ' Each earlier count is capped at the items not yet given out, so no count
+                    ' exceeds the cells that reach its branch.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
 
                     ' The last class is sized as the item count minus the counts already fixed, so
                     ' rounding gains or losses all land here. Because it is computed after the
@@ -106,6 +111,11 @@ Namespace Olap.Data
                         mvarExpectedSimulation.SegmentNumber_C = 1
                     End If
 
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+
                     ' Only SegmentNumber_A to SegmentNumber_C are taken from the configuration. D is always the
                     ' item count minus their sum.
                     mvarExpectedSimulation.SegmentNumber_D = Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C)
@@ -152,6 +162,12 @@ Namespace Olap.Data
                     If mvarExpectedSimulation.SegmentNumber_D = 0 Then
                         mvarExpectedSimulation.SegmentNumber_D = 1
                     End If
+
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
 
                     ' With counts 4, 6, 8 and 10, the E branch starts at position 28.
                     mvarExpectedSimulation.SegmentNumber_E = Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D)
@@ -205,6 +221,13 @@ Namespace Olap.Data
                     If mvarExpectedSimulation.SegmentNumber_E = 0 Then
                         mvarExpectedSimulation.SegmentNumber_E = 1
                     End If
+
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
+                    mvarExpectedSimulation.SegmentNumber_E = Math.Min(mvarExpectedSimulation.SegmentNumber_E, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D))
 
                     ' Only SegmentNumber_A to SegmentNumber_E are read from the configuration for six classes.
                     mvarExpectedSimulation.SegmentNumber_F = Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E)
@@ -262,6 +285,14 @@ Namespace Olap.Data
                     If mvarExpectedSimulation.SegmentNumber_F = 0 Then
                         mvarExpectedSimulation.SegmentNumber_F = 1
                     End If
+
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
+                    mvarExpectedSimulation.SegmentNumber_E = Math.Min(mvarExpectedSimulation.SegmentNumber_E, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D))
+                    mvarExpectedSimulation.SegmentNumber_F = Math.Min(mvarExpectedSimulation.SegmentNumber_F, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E))
 
                     ' For seven classes the remainder goes to G, and SegmentNumber_G from the
                     ' configuration is not read.
@@ -334,8 +365,17 @@ Namespace Olap.Data
                         mvarExpectedSimulation.SegmentNumber_G = 1
                     End If
 
-                    ' H is the only count that can be 0 here, because every earlier count has
-                    ' already been raised to at least 1.
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
+                    mvarExpectedSimulation.SegmentNumber_E = Math.Min(mvarExpectedSimulation.SegmentNumber_E, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D))
+                    mvarExpectedSimulation.SegmentNumber_F = Math.Min(mvarExpectedSimulation.SegmentNumber_F, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E))
+                    mvarExpectedSimulation.SegmentNumber_G = Math.Min(mvarExpectedSimulation.SegmentNumber_G, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F))
+
+                    ' H can be 0 here, as can an earlier count that the cap above lowered when
+                    ' there are fewer items than classes.
                     mvarExpectedSimulation.SegmentNumber_H = Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F + mvarExpectedSimulation.SegmentNumber_G)
 
                     Dim x As Integer
@@ -404,6 +444,16 @@ Namespace Olap.Data
                         mvarExpectedSimulation.SegmentNumber_H = 1
                     End If
 
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
+                    mvarExpectedSimulation.SegmentNumber_E = Math.Min(mvarExpectedSimulation.SegmentNumber_E, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D))
+                    mvarExpectedSimulation.SegmentNumber_F = Math.Min(mvarExpectedSimulation.SegmentNumber_F, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E))
+                    mvarExpectedSimulation.SegmentNumber_G = Math.Min(mvarExpectedSimulation.SegmentNumber_G, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F))
+                    mvarExpectedSimulation.SegmentNumber_H = Math.Min(mvarExpectedSimulation.SegmentNumber_H, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F + mvarExpectedSimulation.SegmentNumber_G))
+
                     ' SegmentNumber_I is the remainder here, but in the ten-class case below it is read
                     ' from the configuration and rounded like the others.
                     mvarExpectedSimulation.SegmentNumber_I = Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F + mvarExpectedSimulation.SegmentNumber_G + mvarExpectedSimulation.SegmentNumber_H)
@@ -453,8 +503,8 @@ Namespace Olap.Data
                     mvarExpectedSimulation.SegmentNumber_H = CInt(Me.SegementationSimulation.SegmentNumber_H * 0.01 * Me.SegmentationCells.Count)
                     mvarExpectedSimulation.SegmentNumber_I = CInt(Me.SegementationSimulation.SegmentNumber_I * 0.01 * Me.SegmentationCells.Count)
 
-                    ' All nine configured counts are raised to at least 1 before J is computed, so
-                    ' nine positions are always set aside for A to I.
+                    ' All nine configured counts are raised to at least 1, then capped at the items
+                    ' left, before J is computed.
                     If mvarExpectedSimulation.SegmentNumber_A = 0 Then
                         mvarExpectedSimulation.SegmentNumber_A = 1
                     End If
@@ -482,6 +532,17 @@ Namespace Olap.Data
                     If mvarExpectedSimulation.SegmentNumber_I = 0 Then
                         mvarExpectedSimulation.SegmentNumber_I = 1
                     End If
+
+                    ' Each earlier count is capped at the items not yet given out.
+                    mvarExpectedSimulation.SegmentNumber_A = Math.Min(mvarExpectedSimulation.SegmentNumber_A, Me.SegmentationCells.Count)
+                    mvarExpectedSimulation.SegmentNumber_B = Math.Min(mvarExpectedSimulation.SegmentNumber_B, Me.SegmentationCells.Count - mvarExpectedSimulation.SegmentNumber_A)
+                    mvarExpectedSimulation.SegmentNumber_C = Math.Min(mvarExpectedSimulation.SegmentNumber_C, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B))
+                    mvarExpectedSimulation.SegmentNumber_D = Math.Min(mvarExpectedSimulation.SegmentNumber_D, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C))
+                    mvarExpectedSimulation.SegmentNumber_E = Math.Min(mvarExpectedSimulation.SegmentNumber_E, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D))
+                    mvarExpectedSimulation.SegmentNumber_F = Math.Min(mvarExpectedSimulation.SegmentNumber_F, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E))
+                    mvarExpectedSimulation.SegmentNumber_G = Math.Min(mvarExpectedSimulation.SegmentNumber_G, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F))
+                    mvarExpectedSimulation.SegmentNumber_H = Math.Min(mvarExpectedSimulation.SegmentNumber_H, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F + mvarExpectedSimulation.SegmentNumber_G))
+                    mvarExpectedSimulation.SegmentNumber_I = Math.Min(mvarExpectedSimulation.SegmentNumber_I, Me.SegmentationCells.Count - (mvarExpectedSimulation.SegmentNumber_A + mvarExpectedSimulation.SegmentNumber_B + mvarExpectedSimulation.SegmentNumber_C + mvarExpectedSimulation.SegmentNumber_D + mvarExpectedSimulation.SegmentNumber_E + mvarExpectedSimulation.SegmentNumber_F + mvarExpectedSimulation.SegmentNumber_G + mvarExpectedSimulation.SegmentNumber_H))
 
                     ' J is the item count minus the nine fixed counts, so every rounding
                     ' difference across nine classes collects in J.
