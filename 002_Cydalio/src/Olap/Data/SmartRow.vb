@@ -49,7 +49,7 @@ Public Class SmartRow
             For i As Integer = .ItemArray.GetLowerBound(0) To .ItemArray.GetUpperBound(0)
                 If .ItemArray(i) IsNot Nothing Then
                     ' Types are matched exactly with GetType Is, so a subclass of these types
-                    ' matches no case.
+                    ' falls through to Case Else and is copied as is.
                     Select Case True
                         Case (.ItemArray(i).GetType Is GetType(StaticHierarchy))
                             ItemArray(i) = CType(.ItemArray(i), StaticHierarchy).Clone
@@ -59,6 +59,8 @@ Public Class SmartRow
                             ItemArray(i) = CType(.ItemArray(i), StaticMember).Clone
                         Case (.ItemArray(i).GetType Is GetType(StaticCell))
                             ItemArray(i) = CType(.ItemArray(i), StaticCell).Clone(False)
+                        Case Else
+                            ItemArray(i) = .ItemArray(i)
                     End Select
                 End If
             Next
