@@ -33,8 +33,8 @@ Namespace Olap.Data
 
         ''' <summary>
         ''' Fills StaticAxes from the "Meta" child and SmartColumns and SmartRows from the "Data"
-        ''' child. Any exception is swallowed, so a failed load returns silently and keeps whatever
-        ''' was added before the failure.
+        ''' child. Any exception is passed on to the caller, and whatever was added before the
+        ''' failure stays in place.
         ''' </summary>
         Public Sub PrepareData(ByVal MySourceNode As XmlNode)
             Try
@@ -266,6 +266,7 @@ Namespace Olap.Data
                     End If
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
