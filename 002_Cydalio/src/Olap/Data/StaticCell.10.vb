@@ -113,9 +113,9 @@ Partial Public Class StaticCell
 
             ElseIf DT = System.Data.DbType.UInt64 Then
 
-                If CLng(CV) < CLng(CType(Me, StaticCell).CV) Then
+                If CULng(CV) < CULng(CType(Me, StaticCell).CV) Then
                     Sign = 1
-                ElseIf CLng(CV) > CLng(CType(Me, StaticCell).CV) Then
+                ElseIf CULng(CV) > CULng(CType(Me, StaticCell).CV) Then
                     Sign = -1
                 Else
                     Sign = 0
