@@ -25,10 +25,10 @@ Namespace Olap.Data
                     Res = System.Xml.XmlConvert.ToString(CDate(Me.VA), System.Xml.XmlDateTimeSerializationMode.Local)
 
                 Case Me.VA.GetType Is GetType(Long)
-                    Res = CInt(Me.VA).ToString
+                    Res = CLng(Me.VA).ToString
 
                 Case Me.VA.GetType Is GetType(ULong)
-                    Res = CUInt(Me.VA).ToString
+                    Res = CULng(Me.VA).ToString
 
                 Case Me.VA.GetType Is GetType(Decimal)
                     ' Decimal, Single and Double text follows the current thread culture, so the
@@ -103,6 +103,7 @@ Namespace Olap.Data
                 Case Me.DT = DbType.Decimal
                     If Subtrahend Is Nothing Then Subtrahend = 0D
                     If Minuend Is Nothing Then Minuend = 0D
+                    ' Unsigned values are subtracted as Decimal, so a fall gives a negative difference.
                     Res = CDec(Minuend) - CDec(Subtrahend)
 
                 Case Me.DT = DbType.Single
@@ -113,12 +114,13 @@ Namespace Olap.Data
                 Case Me.DT = DbType.Int16, Me.DT = DbType.Int32, Me.DT = DbType.Int64
                     If Subtrahend Is Nothing Then Subtrahend = 0
                     If Minuend Is Nothing Then Minuend = 0
-                    Res = CInt(Minuend) - CInt(Subtrahend)
+                    Res = CLng(Minuend) - CLng(Subtrahend)
 
                 Case Me.DT = DbType.UInt16, Me.DT = DbType.UInt32, Me.DT = DbType.UInt64
                     If Subtrahend Is Nothing Then Subtrahend = 0UI
                     If Minuend Is Nothing Then Minuend = 0UI
-                    Res = CUInt(Minuend) - CUInt(Subtrahend)
+                    ' Unsigned values are subtracted as Decimal, so a fall gives a negative difference.
+                    Res = CDec(Minuend) - CDec(Subtrahend)
 
                 Case Me.DT = DbType.Byte
                     Res = Nothing
