@@ -81,11 +81,11 @@ Namespace Olap.Data
                     ' types.
                     If o Is Nothing Then o = 0UI
                     If nv Is Nothing Then nv = 0UI
-                    If CType(nv, UInt64) - CType(o, UInt64) = 0 Then
+                    If CType(nv, UInt64) = CType(o, UInt64) Then
                         Return 0
-                    ElseIf CType(nv, UInt64) - CType(o, UInt64) > 0 Then
+                    ElseIf CType(nv, UInt64) > CType(o, UInt64) Then
                         Return 1
-                    ElseIf CType(nv, UInt64) - CType(o, UInt64) < 0 Then
+                    ElseIf CType(nv, UInt64) < CType(o, UInt64) Then
                         Return -1
                     End If
 
@@ -167,11 +167,11 @@ Namespace Olap.Data
                 Case Me.DT = DbType.UInt16 OrElse Me.DT = DbType.UInt32 OrElse Me.DT = DbType.UInt64
                     If po Is Nothing Then po = 0UI
                     If nv Is Nothing Then nv = 0UI
-                    If CType(po, UInt64) - CType(nv, UInt64) = 0 Then
+                    If CType(po, UInt64) = CType(nv, UInt64) Then
                         Return 0
-                    ElseIf CType(po, UInt64) - CType(nv, UInt64) > 0 Then
+                    ElseIf CType(po, UInt64) > CType(nv, UInt64) Then
                         Return 1
-                    ElseIf CType(po, UInt64) - CType(nv, UInt64) < 0 Then
+                    ElseIf CType(po, UInt64) < CType(nv, UInt64) Then
                         Return -1
                     End If
 
