@@ -73,9 +73,15 @@ Partial Public Class StaticCell
 
         loClone.QM = Me.QM
 
-        loClone.TP = Me.TP
+        loClone.MR = Me.MR
 
-        loClone.TP = Me.TP
+        loClone.MC = Me.MC
+
+        loClone.Matched = Me.Matched
+
+        If MyIncludeCell2 AndAlso Me.mvarStaticCell2 IsNot Nothing Then
+            loClone.mvarStaticCell2 = Me.mvarStaticCell2.Clone()
+        End If
 
         ' Each member is added as its own Clone, so the copy does not share the member list with
         ' this cell.
