@@ -86,7 +86,7 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me(MyCategory.UN))
             End If
         End Function
 
@@ -98,7 +98,7 @@ Namespace Olap.Data
                 MyBase.Add(MyCategory)
                 Return MyBase.Count - 1
             Else
-                Return Me.IndexOf(CType(MyCategory, StaticMember))
+                Return Me.IndexOf(Me(MyCategory.UN))
             End If
         End Function
 
