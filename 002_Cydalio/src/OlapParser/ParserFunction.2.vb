@@ -70,7 +70,7 @@ Partial Public Class ParserFunction
                 ' Names that are not calculated members of the cube are skipped.
                 MyMeasure = MyCube.LocalCalculatedMemberFromUniqueName(MyWithArray.Item(I))
                 If MyMeasure IsNot Nothing Then
-                    If mvarWithExpression <> "" Then
+                    If mvarWithExpression <> "" AndAlso Not mvarWithExpression.EndsWith("|") Then
                         mvarWithExpression = mvarWithExpression & "|"
                     End If
                     mvarWithExpression = mvarWithExpression & MyMeasure.WithMemberExpression(Nothing, "", "", PivotAxisIndex.AxisIndexUndefined)
