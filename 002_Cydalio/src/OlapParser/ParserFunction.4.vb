@@ -140,9 +140,11 @@ Partial Public Class ParserFunction
                                 ' The recursion uses the member's own cube, not MyCube. The inner
                                 ' function is stored on the member's Tag rather than added to this
                                 ' function.
-                                MyInnerFunction = CreateInstance(MyInnerFunctionNode, MyMember.Cube, MyPivotAxisIndex)
-                                If MyInnerFunction IsNot Nothing Then
-                                    MyPivotMember.Tag = MyInnerFunction
+                                If MyInnerFunctionNode IsNot Nothing Then
+                                    MyInnerFunction = CreateInstance(MyInnerFunctionNode, MyMember.Cube, MyPivotAxisIndex)
+                                    If MyInnerFunction IsNot Nothing Then
+                                        MyPivotMember.Tag = MyInnerFunction
+                                    End If
                                 End If
                                 MyPivotFunction.Tag = MyPivotMember
                             End If
