@@ -415,6 +415,11 @@ Partial Public Class ParserHierarchy
             End If
         End If
 
+        If Not String.IsNullOrEmpty(myResult2) Then
+            If Not String.IsNullOrEmpty(myResult) Then myResult &= ",|"
+            myResult &= myResult2 & "|"
+        End If
+
         If Not String.IsNullOrEmpty(myResult) Then myResult = "{|" & myResult & "|}"
 
         'Set Visual Totals
@@ -605,13 +610,13 @@ Partial Public Class ParserHierarchy
                     ' more parameters append no direction.
                     Select Case MyParserFunction.FunctionParameters.Count - 1
                         Case 0
-                            myResult &= "BDESC"
+                            myResult &= ", BDESC"
 
                         Case 1
                             If MyParserFunction.FunctionParameters(1).Expression = "BDESC" Then
-                                myResult &= "BDESC"
+                                myResult &= ", BDESC"
                             Else
-                                myResult &= "BASC"
+                                myResult &= ", BASC"
                             End If
                     End Select
                 End If
@@ -965,8 +970,8 @@ Partial Public Class ParserHierarchy
             If Hierarchy.IsParentChildHierarchy Then
                 If Not String.IsNullOrEmpty(myName) Then
                     For Each myHierarchyLevel As Connectors.Olap.Level In Hierarchy.Levels
-                        If Not (myLevel.LevelProperties Is Nothing) AndAlso myLevel.LevelProperties.Count > 0 Then
-                            myLevelProperty = myLevel.LevelProperties(myName)
+                        If Not (myHierarchyLevel.LevelProperties Is Nothing) AndAlso myHierarchyLevel.LevelProperties.Count > 0 Then
+                            myLevelProperty = myHierarchyLevel.LevelProperties(myName)
 
                             If Not (myLevelProperty Is Nothing) Then
                                 myNewParserMemberProperty = ParserMemberProperty.CreateInstance(myLevelProperty)
