@@ -14,7 +14,7 @@ Namespace OlapParser
             End If
             ' When the unique name is already present, nothing is stored and the stored entry is
             ' kept.
-            Return Me.IndexOf(MyCategory)
+            Return Me.FindIndex(Function(p) p.PropertyUniqueName.ToUpper.Equals(MyCategory.PropertyUniqueName.ToUpper))
         End Function
 
         ''' <summary>
