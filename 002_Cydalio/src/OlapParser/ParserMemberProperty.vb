@@ -492,10 +492,10 @@ Public Class ParserMemberProperty
       MyExpression(4) = """)"
       MyString = String.Concat(MyExpression)
 
-      ' The cast throws InvalidCastException when the source is a MemberProperty. The Catch then
-      ' writes the empty-string false branch, the same as for an MSOLAPServer_2000 source.
+      ' The server type is read from the level, which both source types resolve. If that read fails,
+      ' the Catch writes the empty-string false branch, the same as for an MSOLAPServer_2000 source.
       Try
-        With CType(Me.Source, Connectors.Olap.LevelProperty)
+        With Me.Level
           MyIsDB2 = (.Server.ServerType = Connectors.Olap.OlapServerType.MSOLAPServer_2000)
         End With
         ' For MSOLAPServer_2000 the IIf false branch is an empty string literal. Every other
