@@ -36,7 +36,7 @@ End Sub
 #End Region
 #Region " Initialization "
 ''' <summary>
-''' Isvalid becomes True only if every "SqlConnection" child has a non-empty DataSource, Server and
+''' Isvalid becomes True only if every "DaxConnection" child has a non-empty DataSource, Server and
 ''' Database. An empty root, a missing value or any exception leaves it False, with no error raised.
 ''' </summary>
 Protected Overridable Sub InitialiseDocument()
@@ -51,7 +51,7 @@ Protected Overridable Sub InitialiseDocument()
     For Each mvarNode In mvarRootNode
 
         Select Case mvarNode.Name
-            Case "SqlConnection"
+            Case "DaxConnection"
                 mvarScope = String.Empty
 
                 mvarScope = XMLHelper.ParseCDataSection(mvarNode, "DataSource")
@@ -68,7 +68,7 @@ Protected Overridable Sub InitialiseDocument()
 
     Next
 
-    ' This line is reached only when no "SqlConnection" check returned early.
+    ' This line is reached only when no "DaxConnection" check returned early.
     mvarIsvalid = True
 
   Catch ex As Exception
