@@ -285,7 +285,7 @@ Public Class DataSourceClient
         If NameExists Then
             NewName = MyDataSource.DisplayName
             For i = 1 To Integer.MaxValue
-                NewName = NewName & " " & i.ToString
+                NewName = MyDataSource.DisplayName & " " & i.ToString
                 ' Check unique name
                 NameExists = False
                 For Each x In mvarDataSources
@@ -451,6 +451,7 @@ Public Class DataSourceClient
             Return True
 
         Catch ex As Exception
+            MyError = New Common.ErrorInfo.ApplicationError(Common.ErrorInfo.ErrorTypeEnum.Generic, Common.ErrorInfo.ErrorSeverityEnum.Error, 65535, "Cannot unregister the datasource." & vbCrLf & ex.Message, "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: UnRegisterDatasource()")
         End Try
 
         Return False
@@ -492,8 +493,8 @@ Public Class DataSourceClient
             Return False
         End If
         Found = False
+        Dim LastMatchNode As Xml.XmlNode = Nothing
         Try
-            Dim LastMatchNode As Xml.XmlNode = Nothing
             For Each LastMatchNode In mvarDataSourcesNode.ChildNodes
                 If LastMatchNode.Name.Equals(DATA_SOURCE) Then
                     If LastMatchNode.ChildNodes.Count > 0 Then
@@ -529,8 +530,6 @@ Public Class DataSourceClient
             If LastMatchNode Is Nothing Then
                 Return True
             End If
-            mvarDataSourcesNode.RemoveChild(LastMatchNode)
-            mvarDocument.Save(mvarConfigFile)
 
         Catch ex As Exception
             If MyError Is Nothing Then
@@ -543,10 +542,11 @@ Public Class DataSourceClient
             Return False
         End If
 
+        Dim Ds_Node As Xml.XmlElement = Nothing
         Try
             ' Add new data source
-            Dim Ds_Node As Xml.XmlElement = mvarDocument.CreateElement(DATA_SOURCE)
-            mvarDataSourcesNode.AppendChild(Ds_Node)
+            Ds_Node = mvarDocument.CreateElement(DATA_SOURCE)
+            mvarDataSourcesNode.ReplaceChild(Ds_Node, LastMatchNode)
 
             xn = mvarDocument.CreateElement("DisplayName")
             xn.InnerText = MyNewDS.DisplayName
@@ -590,9 +590,16 @@ Public Class DataSourceClient
 
             mvarDocument.Save(mvarConfigFile)
             MyNewDS.DataSourceID = MyOldDs.DataSourceID
+            mvarDataSources.Remove(MyOldDs)
+            mvarDataSources.Add(MyNewDS)
             Return True
 
         Catch ex As Exception
+            If Ds_Node IsNot Nothing AndAlso Ds_Node.ParentNode Is mvarDataSourcesNode Then
+                mvarDataSourcesNode.ReplaceChild(LastMatchNode, Ds_Node)
+            End If
+            MyError = New Common.ErrorInfo.ApplicationError(Common.ErrorInfo.ErrorTypeEnum.Generic, Common.ErrorInfo.ErrorSeverityEnum.Error, 65535, "Cannot update the datasource." & vbCrLf &
+                              "Check whether you have permission to modify objects in this solution.", "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: UpdateDataSource()")
         End Try
         Return False
     End Function
@@ -611,6 +618,14 @@ Public Class DataSourceClient
         Dim SameNames As Boolean
         SameNames = MyDataSource.DisplayName.Equals(MyNewName)
         If SameNames Then Return True
+        If mvarDataSources IsNot Nothing Then
+            For Each x As DataSource In mvarDataSources
+                If Not x.DataSourceID.Equals(MyDataSource.DataSourceID) AndAlso x.DisplayName.ToUpper.Equals(MyNewName.ToUpper) Then
+                    MyErrorInfo = New Common.ErrorInfo.ApplicationError(Common.ErrorInfo.ErrorTypeEnum.Generic, Common.ErrorInfo.ErrorSeverityEnum.Error, 65535, "DataSource by this name already exists.", "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: RenameDatasource()")
+                    Return False
+                End If
+            Next
+        End If
 
         Try
             If mvarDataSourcesNode Is Nothing Then Return False
@@ -627,9 +642,15 @@ Public Class DataSourceClient
                         If FoundDisplayname IsNot Nothing AndAlso FoundDataSourceNode IsNot Nothing Then
                             If FoundDisplayname.InnerText.ToUpper.Equals(MyDataSource.DisplayName.ToUpper) AndAlso
                                FoundDataSourceNode.InnerText.ToUpper.Equals(MyDataSource.DataSourceID.ToUpper) Then
+                                Dim OldName As String = FoundDisplayname.InnerText
                                 FoundDisplayname.InnerText = MyNewName
+                                Try
+                                    mvarDocument.Save(mvarConfigFile)
+                                Catch
+                                    FoundDisplayname.InnerText = OldName
+                                    Throw
+                                End Try
                                 MyDataSource.DisplayName = MyNewName
-                                mvarDocument.Save(mvarConfigFile)
                                 Return True
                             End If
                         End If
@@ -637,6 +658,7 @@ Public Class DataSourceClient
                 End If
             Next
         Catch ex As Exception
+            MyErrorInfo = New Common.ErrorInfo.ApplicationError(Common.ErrorInfo.ErrorTypeEnum.IO, Common.ErrorInfo.ErrorSeverityEnum.Error, 65535, "Cannot rename the datasource." & vbCrLf & ex.Message, "DataSourceClient", "DataSourceClient " & vbCrLf & "Function: RenameDatasource()")
         End Try
         Return False
     End Function
