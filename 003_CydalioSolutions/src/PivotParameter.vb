@@ -253,8 +253,8 @@ Public Class PivotParameter
 #Region " ParserXMLNode "
 
     ''' <summary>
-    ''' Returns True only when every required element was read. Name, Prompt, DefaultValue,
-    ''' CurrentValue and ID must each exist and be non-empty, or the method returns False. Fields
+    ''' Returns True only when every required element was read. Name, Prompt and ID must each exist
+    ''' and be non-empty, and DefaultValue and CurrentValue must exist, or the method returns False. Fields
     ''' read before the failing element keep their new values, so a False result can leave this
     ''' instance partly overwritten.
     ''' </summary>
@@ -290,17 +290,11 @@ Public Class PivotParameter
             If vnode Is Nothing Then
                 Return False
             End If
-            If String.IsNullOrEmpty(vnode.InnerText) Then
-                Return False
-            End If
             mvarDefaultValue = vnode.InnerText
 
             ' Evaluate CurrentValue
             vnode = MySourceNode.SelectSingleNode("CurrentValue")
             If vnode Is Nothing Then
-                Return False
-            End If
-            If String.IsNullOrEmpty(vnode.InnerText) Then
                 Return False
             End If
             mvarCurrentValue = vnode.InnerText
