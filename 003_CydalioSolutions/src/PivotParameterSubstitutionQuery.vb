@@ -27,11 +27,11 @@ Public Class PivotParameterSubstitutionQuery
                 .CommandText = Me.mvarCommandText
             End If
             If True Then
-                .DataSource = Me.mvarDataSource.Clone
+                .DataSource = Me.DataSource.Clone
             End If
             If True Then
                 'Rule is ready by default.
-                .Rule = Me.mvarRule.Clone()
+                .Rule = Me.Rule.Clone()
             End If
         End With
         Clone = mynewPivotParameterSubstitutionQuery
