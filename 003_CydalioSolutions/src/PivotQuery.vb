@@ -418,16 +418,16 @@ Public Class PivotQuery
                 Try
                     ' This branch runs only when the IDs differ. A matching ID leaves server,
                     ' database and cube untouched even if objDS holds other values.
+                    Dim objPrevious As DataSource = Me.DataSource
                     Me.DataSourceID = objDS.DataSourceID
                     Me.DataSourceName = objDS.DisplayName
                     Me.ServerName = objDS.ServerName
                     Me.DatabaseName = objDS.DatabaseName
                     Me.CubeName = objDS.CubeName
 
-                    ' Me.DataSource is read again here, after DataSourceID was written above.
-                    ' This call therefore resolves through the new ID, not the one held before
-                    ' the switch.
-                    Me.DataSource.Disconnect()
+                    ' objPrevious was resolved before DataSourceID was written above, so this
+                    ' call disconnects the data source held before the switch.
+                    objPrevious.Disconnect()
                 Catch mvarException As Exception
 
                 End Try
