@@ -546,7 +546,7 @@ Public Class RankQuadrantQuery
 
             Dim MyTest As Boolean
 
-            MyTest = Not String.IsNullOrEmpty(Value) AndAlso Not Value.Equals(Me.DataSourceName)
+            MyTest = Not String.IsNullOrEmpty(Value) AndAlso Not Value.Equals(Me.DataSourceID)
 
             If Not MyTest Then Exit Property
 
