@@ -165,7 +165,7 @@ Public Class ReportGroup
                 ' A missing or empty "Lag" value gives 0, as does a missing root node.
                 If Not String.IsNullOrEmpty(txtValue) AndAlso IsNumeric(txtValue) Then
 
-                    retValue = Xml.XmlConvert.ToInt32(txtValue)
+                    If Not Integer.TryParse(txtValue, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, retValue) Then retValue = 0
                 Else
                     retValue = 0
                 End If
