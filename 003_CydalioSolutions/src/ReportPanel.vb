@@ -623,6 +623,7 @@ Public Class ReportPanel
         Get
 
             Dim myLag As String
+            Dim myLagValue As Integer
 
             ' A missing root node reads as a lag of 0 instead of querying the XML.
             If Me.RootNode Is Nothing Then
@@ -636,10 +637,10 @@ Public Class ReportPanel
             'Check that node has a numeric value
             If Not String.IsNullOrEmpty(myLag) Then
 
-                If IsNumeric(myLag) Then
+                If Integer.TryParse(myLag, myLagValue) Then
 
                     'Assign numeric value
-                    Return XmlConvert.ToInt32(myLag)
+                    Return myLagValue
 
                 End If
 
@@ -779,9 +780,9 @@ Public Class ReportPanel
     ''' <remarks></remarks>
     Public Function GetMDXQuery() As PivotQuery
 
-        ' Builds a new PivotQuery from the panel root node on every call. It neither returns nor
+        ' Builds a new PivotQuery from the panel's MdxQuery node on every call. It neither returns nor
         ' updates the object held in Tag.
-        Dim MdxQuery As New PivotQuery(Me, mvarRootNode)
+        Dim MdxQuery As New PivotQuery(Me, XMLHelper.GetXmlNode(mvarRootNode, "MdxQuery"))
 
         Return MdxQuery
 
@@ -803,7 +804,7 @@ Public Class ReportPanel
             End If
 
             ' Checks use exact type identity, so a subclass of these types falls to Case Else.
-            ' Only these four types yield a data source; DAXQuery, WebBrowser, ReportViewer and
+            ' Only these five types yield a data source; WebBrowser, ReportViewer and
             ' KPIViewer tags give Nothing.
             Select Case True
 
@@ -814,6 +815,10 @@ Public Class ReportPanel
                 Case Me.Tag.GetType Is GetType(SqlQuery)
 
                     Return DirectCast(Me.Tag, SqlQuery).DataSource
+
+                Case Me.Tag.GetType Is GetType(DAXQuery)
+
+                    Return DirectCast(Me.Tag, DAXQuery).DataSource
 
                 Case Me.Tag.GetType Is GetType(SegmentationQuery)
 
@@ -860,7 +865,7 @@ Public Class ReportPanel
 
         End If
 
-        ' Uses the same exact-type matching as DataSource, but DAXQuery is handled here as well.
+        ' Uses the same exact-type matching as DataSource.
         ' SegmentationQuery, WebBrowser, ReportViewer and KPIViewer tags are left untouched.
         Select Case True
 
@@ -892,7 +897,7 @@ Public Class ReportPanel
                 End If
 
                 'Different datasource
-                If Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
+                If myPreviousDataSource IsNot Nothing AndAlso Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
 
                     ' Only DataSourceID decides whether to switch. A replacement with the same ID
                     ' but a different server or database is ignored. An exception partway through
@@ -938,7 +943,7 @@ Public Class ReportPanel
                 End If
 
                 'Different datasource
-                If Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
+                If myPreviousDataSource IsNot Nothing AndAlso Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
 
                     Try
 
@@ -979,7 +984,7 @@ Public Class ReportPanel
                 End If
 
                 'Different datasource
-                If Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
+                If myPreviousDataSource IsNot Nothing AndAlso Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
 
                     Try
 
@@ -1021,7 +1026,7 @@ Public Class ReportPanel
                 End If
 
                 'Different datasource
-                If Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
+                If myPreviousDataSource IsNot Nothing AndAlso Not myPreviousDataSource.DataSourceID.Equals(MyReplaceDataSource.DataSourceID) Then
 
                     Try
 
