@@ -538,7 +538,7 @@ Public Class SegmentationQuery
         Set(ByVal value As String)
 
             Dim myResult As Boolean
-            If String.IsNullOrEmpty(value) = False AndAlso value.Equals(Me.DataSourceName) = False Then
+            If String.IsNullOrEmpty(value) = False AndAlso value.Equals(Me.DataSourceID) = False Then
                 myResult = True
             End If
 
