@@ -277,6 +277,7 @@ EndRecursiveFind:
     Public ReadOnly Property ReportsLocation() As String
         Get
             ' For example, "C:\Work\Sales" gives "C:\Work\Sales\Reports".
+            If String.IsNullOrEmpty(mvarDisplayLocation) Then Return String.Empty
             Return mvarDisplayLocation & "\Reports"
         End Get
     End Property
@@ -374,7 +375,7 @@ EndRecursiveFind:
                 FileName = Replace(ExternalFile.Name, ExternalFile.DirectoryName, String.Empty)
                 FileName = Replace(FileName, "\", String.Empty)
                 FileName = Replace(FileName, "/", String.Empty)
-                FileName = Replace(FileName, ExternalFile.Extension, String.Empty)
+                If FileName.EndsWith(ExternalFile.Extension, StringComparison.Ordinal) Then FileName = FileName.Substring(0, FileName.Length - ExternalFile.Extension.Length)
 
                 FileNameTemp = String.Empty
                 FileNameTemp = Me.ExternalReports.DisplayLocation & "\" & FileName & ExternalFile.Extension
