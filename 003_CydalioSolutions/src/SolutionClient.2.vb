@@ -87,10 +87,9 @@ Partial Public Class SolutionClient
                     If mvarSolutionsNode.ChildNodes.Count > 0 Then
 
                         Try
-                            ' Each child is cast to XmlElement, so a comment or other
-                            ' non-element node throws and ends the loop. Solutions added
-                            ' before it are kept.
-                            For Each nodeSolution As Xml.XmlElement In mvarSolutionsNode.ChildNodes
+                            ' Each child is read as a plain node, so a comment or other
+                            ' non-element node is passed over by the name check below.
+                            For Each nodeSolution As Xml.XmlNode In mvarSolutionsNode.ChildNodes
 
                                 If nodeSolution.Name.Equals("Solution") Then
 
