@@ -19,7 +19,11 @@ Partial Public Class SolutionClient
                 If Not MyString = "" Then
                     Dim MyFont As Font = ParseEditorFontString(MyString)
                     If Not MyFont Is Nothing Then
-                        mvarEditorFont = MyFont
+                        If Object.Equals(mvarEditorFont, MyFont) Then
+                            MyFont.Dispose()
+                        Else
+                            mvarEditorFont = MyFont
+                        End If
                     End If
                 End If
             End If
@@ -42,10 +46,12 @@ Partial Public Class SolutionClient
     ''' </summary>
     Private Sub BuildEditorFontString()
         Dim MyString As [String] = ""
-        MyString = MyString + "FontFamily:" + mvarEditorFont.FontFamily.Name + ";"
-        MyString = MyString + "FontSize:" + mvarEditorFont.[Size].ToString() + ";"
-        MyString = MyString + "FontStyle:" + mvarEditorFont.Style.ToString() + ";"
-        MyString = MyString + "GraphicsUnit:" + mvarEditorFont.Unit.ToString() + ";"
+        If mvarEditorFont IsNot Nothing Then
+            MyString = MyString + "FontFamily:" + mvarEditorFont.FontFamily.Name + ";"
+            MyString = MyString + "FontSize:" + mvarEditorFont.[Size].ToString() + ";"
+            MyString = MyString + "FontStyle:" + mvarEditorFont.Style.ToString() + ";"
+            MyString = MyString + "GraphicsUnit:" + mvarEditorFont.Unit.ToString() + ";"
+        End If
         ' A failed write or save is swallowed, so the new font lives only in the field until a
         ' later save succeeds.
         Try
