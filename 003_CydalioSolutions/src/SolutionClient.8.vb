@@ -52,9 +52,10 @@ Partial Public Class SolutionClient
                 SolMember.Name = CalcMember.Name
                 SolMember.Caption = CalcMember.Caption
                 SolMember.Expression = CalcMember.Expression
-                ' ParentMember must not be Nothing. Otherwise this throws before the Add, so
-                ' nothing is saved and no event is raised.
-                SolMember.ParentUniqueName = CalcMember.ParentMember.UniqueName
+                ' A top-level member has no ParentMember, so ParentUniqueName is left unset.
+                If CalcMember.ParentMember IsNot Nothing Then
+                    SolMember.ParentUniqueName = CalcMember.ParentMember.UniqueName
+                End If
                 SolHierarchy.Members.Add(SolMember)
                 ' Each call saves at most once, right after the single Add.
                 Me.SolutionObjectsClient.SaveDocument()
