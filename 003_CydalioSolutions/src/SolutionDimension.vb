@@ -98,7 +98,7 @@ Public Class SolutionDimension
 
                 ' A DisplayName whose first child is not a CDATA section ends the whole read, so
                 ' any hierarchies after it are skipped.
-                For Each xChildElement In MyItemRoot.ChildNodes
+                For Each xChildElement In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
                     cm = xChildElement.Name
                     If cm = "DisplayName" Then
                         If xChildElement.ChildNodes Is Nothing Then
@@ -128,7 +128,7 @@ Public Class SolutionDimension
                             Continue For
                         End If
 
-                        For Each xNextElement In xChildElement.ChildNodes
+                        For Each xNextElement In xChildElement.ChildNodes.OfType(Of XmlElement)()
                             ' Children not named SolutionHierarchy are ignored, and hierarchies
                             ' failing IsValid are dropped.
                             If Not xNextElement.Name.Equals(GetType(SolutionHierarchy).Name) Then
