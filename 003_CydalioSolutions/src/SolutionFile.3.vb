@@ -61,9 +61,9 @@ Partial Public Class SolutionFile
                     MyErrorInfo = New Cydalio.Common.ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.UI, ErrorInfo.ErrorSeverityEnum.Error, 1000, "File name already exists.", GetType(SolutionFile).ToString, "")
                     RenameFile = False
                 Else
-                    ' The file is moved before any state changes. If Move throws, the empty
-                    ' Catch leaves Name and FullName untouched, the result at its default
-                    ' False, and MyErrorInfo unset.
+                    ' The file is moved before any state changes. If Move throws, the
+                    ' Catch leaves Name and FullName untouched, returns False and sets
+                    ' MyErrorInfo with the reason.
                     File.Move(Me.FullName, MyNewFile)
 
                     MyFileInfo = New FileInfo(MyNewFile)
@@ -71,7 +71,8 @@ Partial Public Class SolutionFile
                     RenameFile = True
                 End If
             Catch ex As Exception
-
+                MyErrorInfo = New Cydalio.Common.ErrorInfo.ApplicationError(ErrorInfo.ErrorTypeEnum.UI, ErrorInfo.ErrorSeverityEnum.Error, 1000, ex.Message, GetType(SolutionFile).ToString, "")
+                RenameFile = False
             End Try
         End If
 
