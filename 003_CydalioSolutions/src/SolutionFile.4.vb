@@ -398,6 +398,7 @@ Partial Public Class SolutionFile
                 InitialiseDocument()
             End If
         Catch myException As Exception
+            Throw
         End Try
     End Sub
 
