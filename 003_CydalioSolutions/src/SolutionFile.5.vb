@@ -18,7 +18,7 @@ Partial Public Class SolutionFile
     ''' </summary>
     Public Sub ReCreateDocument(ByVal MyReportSheetTypes As ReportSheetTypes, ByVal MyLinkedParameters As LinkedParameters, ByVal MyComments As String, ByVal MyAllowCascading As Boolean)
 
-        ' Any exception from here on lands in the empty Catch, so the caller gets no signal.
+        ' Any exception from here on is passed on to the caller from the Catch.
         ' By then mvarDocument has already been replaced, and the file may not have been
         ' written. For example, a Nothing MyReportSheetTypes or a data source whose File is
         ' Nothing stops the rebuild before anything is saved.
@@ -396,6 +396,7 @@ Partial Public Class SolutionFile
             End If
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
