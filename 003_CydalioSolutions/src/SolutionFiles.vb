@@ -22,8 +22,8 @@ Partial Public Class SolutionFiles
                 ind = Me.Count - 1
             Case True
 
-                ' IndexOf searches for the passed object by its own equality, not by path.
-                ind = Me.IndexOf(MyCategory)
+                ' Look up the entry already stored under this path and return its index.
+                ind = Me.IndexOf(Me.Item(MyCategory.FullName))
 
         End Select
 
