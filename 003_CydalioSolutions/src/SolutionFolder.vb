@@ -293,6 +293,7 @@ Public Class SolutionFolder
 
             Dim myNewFile As SolutionFile
             Dim myNewName As String
+            Dim myFiles As SolutionFiles = Me.SolutionFiles
 
             If String.IsNullOrEmpty(myLocation) Then
 
@@ -321,7 +322,7 @@ Public Class SolutionFolder
 
             If myNewFile.IsValid Then
 
-                Me.SolutionFiles.Add(myNewFile)
+                myFiles.Add(myNewFile)
 
                 Return myNewFile
 
@@ -355,6 +356,7 @@ Public Class SolutionFolder
         Try
 
             Dim myFolderName As String
+            Dim myFolders As SolutionFolders = Me.SolutionFolders
 
             If Me.SolutionFiles.Count > 0 AndAlso Not Me.SolutionFolders(MyItem.DisplayLocation) Is Nothing Then
 
@@ -389,7 +391,7 @@ Public Class SolutionFolder
 
             If myNewFolder.IsValid Then
 
-                Me.SolutionFolders.Add(myNewFolder)
+                myFolders.Add(myNewFolder)
 
                 ' The listed folder is returned: the one read from disk, if it was.
                 Return Me.SolutionFolders(myNewFolder.DisplayLocation)
@@ -474,9 +476,9 @@ Public Class SolutionFolder
 
         Next
 
-        If i = myLimit Then
+        If i > myLimit Then
 
-            GetCopyFileName(MyLocation, MyStartName, MyExtension, myLimit * 2)
+            Return GetCopyFileName(MyLocation, MyStartName, MyExtension, myLimit * 2)
 
         End If
 
@@ -528,9 +530,9 @@ Public Class SolutionFolder
 
         Next
 
-        If i = myLimit Then
+        If i > myLimit Then
 
-            GetCopyDirectoryName(MyLocation, MyStartName, myLimit * 2)
+            Return GetCopyDirectoryName(MyLocation, MyStartName, myLimit * 2)
 
         End If
 
@@ -677,7 +679,8 @@ Public Class SolutionFolder
             ' move.
             myLocation = mvarParent.DisplayLocation & "\" & MyNewName
 
-            myExists = System.IO.Directory.Exists(myLocation)
+            myExists = System.IO.Directory.Exists(myLocation) AndAlso _
+                Not String.Equals(Me.DisplayName, MyNewName, StringComparison.OrdinalIgnoreCase)
 
             If myExists = False Then
                 Rename(Me.DisplayLocation, myLocation)
