@@ -59,7 +59,7 @@ Public Class SolutionMeasure
     ''' </summary>
     Protected Overrides Sub InitialiseDocument(ByVal MyItemRoot As System.Xml.XmlElement)
         Try
-            Dim currentNode As System.Xml.XmlElement
+            Dim currentNode As System.Xml.XmlNode
             Dim propertyName As String
             Dim propertyValue As String
             Dim scopeValue As String
@@ -68,9 +68,9 @@ Public Class SolutionMeasure
             ' which XML is accepted.
             If MyItemRoot.Name.Equals(GetType(SolutionMeasure).Name) = False Then Exit Sub
             If MyItemRoot.ChildNodes.Count <= 0 Then Exit Sub
-            ' Each child is cast to XmlElement, so a comment or text node raises an error and
-            ' stops reading the rest.
+            ' Children that are not elements, such as comments or text nodes, are skipped.
             For Each currentNode In MyItemRoot.ChildNodes
+                If currentNode.NodeType <> System.Xml.XmlNodeType.Element Then Continue For
                 propertyName = currentNode.Name
                 ' For ID, DisplayName and Expression, a missing or non-CDATA value exits the
                 ' whole method, so elements after it are never read.
