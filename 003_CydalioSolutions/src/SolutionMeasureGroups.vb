@@ -12,8 +12,8 @@ Public Class SolutionMeasureGroups : Inherits List(Of SolutionMeasureGroup)
             Insert(Count, MyCategory)
             Return Count - 1
         Else
-            ' IndexOf compares with Equals, not by name.
-            Return IndexOf(MyCategory)
+            ' Returns the index of the existing group with the same name.
+            Return IndexOf(Me.Item(MyCategory.Name))
         End If
 
     End Function
@@ -25,7 +25,7 @@ Public Class SolutionMeasureGroups : Inherits List(Of SolutionMeasureGroup)
                 Insert(Count, MyCategory)
                 Return Count - 1
             Else
-                Return IndexOf(MyCategory)
+                Return IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False the name is not checked, so a name can occur twice.
