@@ -167,7 +167,7 @@ Public Class SolutionNamedSetGroup
 
         Try
 
-            Dim MyNode As XmlElement
+            Dim MyNode As XmlNode
             Dim MyElementNode As String
             Dim MySolutionNamedSet As SolutionNamedSet
 
@@ -204,7 +204,7 @@ Public Class SolutionNamedSetGroup
                     If MyNode.ChildNodes Is Nothing Then Continue For
                     If MyNode.ChildNodes.Count <= 0 Then Continue For
 
-                    For Each MyMemberNode As XmlElement In MyNode.ChildNodes
+                    For Each MyMemberNode As XmlElement In MyNode.ChildNodes.OfType(Of XmlElement)()
 
                         If MyMemberNode.Name.Equals(GetType(SolutionNamedSet).Name) = False Then Continue For
 
