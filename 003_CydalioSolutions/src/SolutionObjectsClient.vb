@@ -210,8 +210,8 @@ Public Class SolutionObjectsClient
 
         ' The whole server subtree is cleared and rebuilt from the in-memory objects, so anything
         ' in the file that the object model does not hold is dropped on save. Me.SolutionServers
-        ' is read after this clear, and its lazy load parses this same node. The collection must
-        ' therefore already be filled before saving, or the file is written with no servers.
+        ' is read before this clear, because its lazy load parses this same node.
+        Dim objServers As SolutionServers = Me.SolutionServers
         Me.mvarSolutionServersNode.RemoveAll()
 
         Dim xmlCData As System.Xml.XmlCDataSection
@@ -220,7 +220,7 @@ Public Class SolutionObjectsClient
         Dim xmlChildItem As XmlElement
         Dim xmlGroupItem As XmlElement
 
-        For Each objItem As SolutionServer In Me.SolutionServers
+        For Each objItem As SolutionServer In objServers
           xmlItem = Me.mvarDocument.CreateElement(GetType(SolutionServer).Name)
 
           Me.mvarSolutionServersNode.AppendChild(xmlItem)
@@ -589,10 +589,13 @@ Public Class SolutionObjectsClient
 
                 '' <SubQueries/>
 
+                xmlMeasureItems = Me.mvarDocument.CreateElement(GetType(SolutionSubQueries).Name)
+                xmlSubQueryGroup.AppendChild(xmlMeasureItems)
+
                 For Each objSubQuery As SolutionSubQuery In objSubQueryGroup.SolutionSubQueries
 
                   xmlSubQueryItem = Me.mvarDocument.CreateElement(GetType(SolutionSubQuery).Name)
-                  xmlSubQueryGroups.AppendChild(xmlSubQueryItem)
+                  xmlMeasureItems.AppendChild(xmlSubQueryItem)
 
                   xmlData = Me.mvarDocument.CreateElement("DisplayName")
                   xmlSubQueryItem.AppendChild(xmlData)
@@ -617,12 +620,13 @@ Public Class SolutionObjectsClient
         Next
 
         ' This saves through the file-name overload, which takes its encoding from the document's
-        ' declaration rather than from a StreamWriter as at load time. Any exception before this
-        ' line is swallowed, leaving the file as it was and the node partly rebuilt in memory.
+        ' declaration rather than from a StreamWriter as at load time. Any exception here or before
+        ' this line is passed to the caller, leaving the file as it was and the node possibly
+        ' partly rebuilt in memory.
         Me.mvarDocument.Save(mvarConfigFile)
 
       Catch ex As Exception
-
+        Throw
       End Try
       exit do
     Loop
@@ -657,9 +661,8 @@ Public Class SolutionObjectsClient
                     Dim xmlData As XmlElement
                     Dim objSolutionServer As SolutionServer
                     ' LoadXml drops insignificant whitespace by default. A comment or other
-                    ' non-element child still fails the cast to XmlElement; the exception is
-                    ' swallowed and loading stops with the servers read so far.
-                    For Each xmlData In Me.mvarSolutionServersNode.ChildNodes
+                    ' non-element child is passed over.
+                    For Each xmlData In Me.mvarSolutionServersNode.ChildNodes.OfType(Of XmlElement)()
 
                         If xmlData.Name.Equals(GetType(SolutionServer).Name) Then
 
@@ -709,11 +712,11 @@ Public Class SolutionObjectsClient
 
                     If mvarSolutionServers Is Nothing Then mvarSolutionServers = New SolutionServers()
 
-                    If Me.mvarSolutionServers.Count > 0 Then
+                    If Me.SolutionServers.Count > 0 Then
 
-                        ' The lookup reads the field, which does not trigger the lazy parse of the
-                        ' XML. The Add below goes through the SolutionServers property, which
-                        ' parses the file first if the collection is still empty.
+                        ' The count above goes through the SolutionServers property, which parses
+                        ' the file first if the collection is still empty, so the lookup sees the
+                        ' stored servers.
                         objReturnValue = Me.mvarSolutionServers(MyServerName)
                     End If
 
