@@ -133,9 +133,8 @@ Public Class SolutionCube
             ' one of these classes changes which XML is accepted.
             If (Not MyItemRoot.Name.Equals(GetType(SolutionCube).Name)) Then Exit Sub
             If (MyItemRoot.ChildNodes.Count <= 0) Then Exit Sub
-            ' Each child is cast to XmlElement, so a comment or text node here throws and ends
-            ' the read through the catch.
-            For Each MyElement As XmlElement In MyItemRoot.ChildNodes
+            ' Children that are not elements, such as comments, are passed over.
+            For Each MyElement As XmlElement In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
                 MyElementName = MyElement.Name
                 If (MyElementName = "DisplayName") Then
                     ' Unlike the other sections, a missing or malformed DisplayName exits the
@@ -150,7 +149,7 @@ Public Class SolutionCube
                 ElseIf (MyElementName = GetType(SolutionDimensions).Name) Then
                     If (MyElement.ChildNodes Is Nothing) Then Continue For
                     If (MyElement.ChildNodes.Count <= 0) Then Continue For
-                    For Each MyDimensionElement In MyElement.ChildNodes
+                    For Each MyDimensionElement In MyElement.ChildNodes.OfType(Of XmlElement)()
                         ' Children with any other name are skipped rather than treated as
                         ' errors.
                         If (MyDimensionElement.Name.Equals(GetType(SolutionDimension).Name)) Then
@@ -165,7 +164,7 @@ Public Class SolutionCube
                 ElseIf (MyElementName = GetType(SolutionMeasureGroups).Name) Then
                     If (MyElement.ChildNodes Is Nothing) Then Continue For
                     If (MyElement.ChildNodes.Count <= 0) Then Continue For
-                    For Each MyMeasureGroupElement In MyElement.ChildNodes
+                    For Each MyMeasureGroupElement In MyElement.ChildNodes.OfType(Of XmlElement)()
                         If (MyMeasureGroupElement.Name.Equals(GetType(SolutionMeasureGroup).Name)) Then
                             MyMeasureGroup = New SolutionMeasureGroup(Me, MyMeasureGroupElement)
                             If (MyMeasureGroup.IsValid) Then
@@ -176,7 +175,7 @@ Public Class SolutionCube
                 ElseIf (MyElementName = GetType(SolutionNamedSetGroups).Name) Then
                     If (MyElement.ChildNodes Is Nothing) Then Continue For
                     If (MyElement.ChildNodes.Count <= 0) Then Continue For
-                    For Each MyNamedSetGroupElement In MyElement.ChildNodes
+                    For Each MyNamedSetGroupElement In MyElement.ChildNodes.OfType(Of XmlElement)()
                         If (MyNamedSetGroupElement.Name.Equals(GetType(SolutionNamedSetGroup).Name)) Then
                             MyNamedSetGroup = New SolutionNamedSetGroup(Me, MyNamedSetGroupElement)
                             If (MyNamedSetGroup.IsValid) Then
@@ -187,7 +186,7 @@ Public Class SolutionCube
                 ElseIf (MyElementName = GetType(SolutionSubQueryGroups).Name) Then
                     If (MyElement.ChildNodes Is Nothing) Then Continue For
                     If (MyElement.ChildNodes.Count <= 0) Then Continue For
-                    For Each MySubQueryGroupElement In MyElement.ChildNodes
+                    For Each MySubQueryGroupElement In MyElement.ChildNodes.OfType(Of XmlElement)()
                         If (MySubQueryGroupElement.Name.Equals(GetType(SolutionSubQueryGroup).Name)) Then
                             MySubQueryGroup = New SolutionSubQueryGroup(Me, MySubQueryGroupElement)
                             If (MySubQueryGroup.IsValid) Then

@@ -71,9 +71,8 @@ Public Class SolutionDatabase
             If Not MyItemRoot.Name().Equals(GetType(SolutionDatabase).Name()) Then Exit Sub
             If MyItemRoot.ChildNodes().Count <= 0 Then Exit Sub
 
-            ' Any child that is not an XmlElement fails this cast, and the catch below then ends
-            ' parsing silently.
-            For Each MyElement In MyItemRoot.ChildNodes()
+            ' Children that are not elements, such as comments, are passed over.
+            For Each MyElement In MyItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)()
 
                 Select Case MyElement.Name
                     Case "DisplayName"
@@ -92,7 +91,7 @@ Public Class SolutionDatabase
 
                         If MyElement.ChildNodes IsNot Nothing Then
                             If MyElement.ChildNodes.Count <= 0 Then Exit Select
-                            For Each MyChildElement In MyElement.ChildNodes()
+                            For Each MyChildElement In MyElement.ChildNodes.OfType(Of System.Xml.XmlElement)()
 
                                 If Not MyChildElement.Name.Equals(GetType(SolutionCube).Name()) _
                                     Then Continue For

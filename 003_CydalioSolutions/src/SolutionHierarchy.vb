@@ -63,9 +63,8 @@ Public Class SolutionHierarchy
             ' hierarchy empty.
             If Not MyItemRoot.Name.Equals(GetType(SolutionHierarchy).Name) Then Exit Sub
             If MyItemRoot.ChildNodes.Count <= 0 Then Exit Sub
-            ' Each child is cast to XmlElement, so a comment or text node throws and the Catch
-            ' ends reading there.
-            For Each MyRootChild As XmlElement In MyItemRoot.ChildNodes
+            ' Children that are not elements, such as comments, are passed over.
+            For Each MyRootChild As XmlElement In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
                 Select Case MyRootChild.Name
                     Case "DisplayName"
                         ' Exit Sub, not Exit Select: a DisplayName without a leading CDATA child
@@ -77,7 +76,7 @@ Public Class SolutionHierarchy
                     Case GetType(SolutionMembers).Name
                         If MyRootChild.ChildNodes Is Nothing Then Exit Select
                         If MyRootChild.ChildNodes.Count <= 0 Then Exit Select
-                        For Each MyKeyDescriptionItem As XmlElement In MyRootChild.ChildNodes
+                        For Each MyKeyDescriptionItem As XmlElement In MyRootChild.ChildNodes.OfType(Of XmlElement)()
                             If Not MyKeyDescriptionItem.Name.Equals(GetType(SolutionMember).Name) Then Continue For
                             Dim mvarKeyDescription As New SolutionMember(Me, MyKeyDescriptionItem)
                             If mvarKeyDescription.IsValid Then Me.SolutionMembers.Add(mvarKeyDescription)
@@ -85,7 +84,7 @@ Public Class SolutionHierarchy
                     Case GetType(SolutionSets).Name
                         If MyRootChild.ChildNodes Is Nothing Then Exit Select
                         If MyRootChild.ChildNodes.Count <= 0 Then Exit Select
-                        For Each MyMemberItem As XmlElement In MyRootChild.ChildNodes
+                        For Each MyMemberItem As XmlElement In MyRootChild.ChildNodes.OfType(Of XmlElement)()
                             If Not MyMemberItem.Name.Equals(GetType(SolutionSet).Name) Then Continue For
                             Dim mvarMember As New SolutionSet(Me, MyMemberItem)
                             If mvarMember.IsValid Then Me.SolutionSets.Add(mvarMember)

@@ -149,9 +149,8 @@ Partial Public Class SolutionMember
 
             If (MyItemRoot.ChildNodes.Count <= 0) Then Exit Sub
 
-            ' Every child node is taken as an XmlElement, so a comment or text node among them
-            ' raises an exception that ends reading.
-            For Each ItemAttributes In MyItemRoot.ChildNodes
+            ' Children that are not elements, such as comments, are passed over.
+            For Each ItemAttributes In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
 
                 mvarValue = ItemAttributes.Name
 

@@ -108,7 +108,7 @@ Public Class SolutionNamedSet
             Dim MySkip As Boolean
 
             Try
-                NodeEnum = MyItemRoot.ChildNodes.GetEnumerator
+                NodeEnum = MyItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)().GetEnumerator
                 While NodeEnum.MoveNext
                     'Try and populate each valid property, we don't need to worry about
                     'the validity of this document at this point

@@ -69,7 +69,10 @@ Public Class SolutionServer
             ElseIf MyItemRoot.ChildNodes.Count <= 0 Then
             Else
 
-                For Each MyItem As XmlElement In MyItemRoot.ChildNodes
+                For Each MyNode As XmlNode In MyItemRoot.ChildNodes
+
+                    Dim MyItem As XmlElement = TryCast(MyNode, XmlElement)
+                    If MyItem Is Nothing Then Continue For
 
                     Select Case MyItem.Name
                         Case "DisplayName"
@@ -92,9 +95,11 @@ Public Class SolutionServer
                             ElseIf MyItem.ChildNodes.Count <= 0 Then
                             Else
 
-                                For Each MyChild As XmlElement In MyItem.ChildNodes
+                                For Each MyChildNode As XmlNode In MyItem.ChildNodes
 
-                                    If MyChild.Name.Equals(GetType(SolutionDatabase).Name) Then
+                                    Dim MyChild As XmlElement = TryCast(MyChildNode, XmlElement)
+
+                                    If MyChild IsNot Nothing AndAlso MyChild.Name.Equals(GetType(SolutionDatabase).Name) Then
 
                                         Dim MyDatabase As SolutionDatabase = New SolutionDatabase(Me, MyChild)
 

@@ -70,7 +70,7 @@ Public Class SolutionSet
             If MyItemRoot.Name.Equals(GetType(SolutionSet).Name) = False Then Return
             If MyItemRoot.ChildNodes.Count <= 0 Then Return
 
-            For Each MyElement As XmlElement In MyItemRoot.ChildNodes
+            For Each MyElement As XmlElement In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
                 Select Case MyElement.Name
                     Case "ID"
                         If MyElement.ChildNodes Is Nothing Then Return

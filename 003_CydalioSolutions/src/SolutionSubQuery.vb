@@ -60,7 +60,7 @@ Public Class SolutionSubQuery
             Dim mynode As System.Xml.XmlElement
             Dim tmp As String
 
-            For Each mynode In MyItemRoot.ChildNodes
+            For Each mynode In MyItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)()
                 tmp = CType(mynode.Name, String)
 
                 If (tmp = "DisplayName") Then

@@ -60,7 +60,7 @@ Public Class SolutionSubQueryGroup : Inherits SolutionBase
             Dim Node As XmlElement
             Dim NodeName As String
 
-            For Each Node In MyItemRoot.ChildNodes
+            For Each Node In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
 
                 NodeName = Node.Name
 
@@ -82,7 +82,7 @@ Public Class SolutionSubQueryGroup : Inherits SolutionBase
 
                     Dim SubNode As XmlElement
                     Dim SubQuery As SolutionSubQuery
-                    For Each SubNode In Node.ChildNodes
+                    For Each SubNode In Node.ChildNodes.OfType(Of XmlElement)()
 
                         If SubNode.Name.Equals(GetType(SolutionSubQuery).Name) Then
 
