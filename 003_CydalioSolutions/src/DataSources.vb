@@ -12,9 +12,8 @@ Public Class DataSources
             Me.Insert(Me.Count, MyCategory)
             i = Me.Count - 1
         Else
-            ' On a duplicate ID this searches for the passed object with default equality, not
-            ' for the stored item with that ID, so it can return -1.
-            i = IndexOf(MyCategory)
+            ' On a duplicate ID the index is that of the stored item with that ID.
+            i = IndexOf(Item(MyCategory.DataSourceID))
         End If
         Return i
     End Function

@@ -6,14 +6,14 @@ Public Class LinkedParameters
 #Region "Methods"
     ''' <summary>
     ''' IDs are unique ignoring case. Insert at Count appends, so Count - 1 is the new index; for a
-    ''' duplicate ID nothing is added and IndexOf finds only this same object, else -1.
+    ''' duplicate ID nothing is added and the index of the parameter holding that ID is returned.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As LinkedParameter) As Integer
         If Me.CheckingExistingItem(MyCategory.ID) = False Then
             Me.Insert(Count, MyCategory)
             Return Me.Count - 1
         Else
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.ID))
         End If
     End Function
 

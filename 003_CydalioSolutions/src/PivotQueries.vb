@@ -32,7 +32,7 @@ Public Class PivotGraphQueries
         Else
             ' This panel is already listed, so the list is left unchanged and the existing
             ' entry is not replaced.
-            MyResult = Me.IndexOf(MyCategory)
+            MyResult = Me.IndexOf(Me.Item(MyCategory.PanelID))
         End If
         Return MyResult
     End Function
@@ -93,7 +93,7 @@ Public Class PivotGraph3DQueries
             Me.Insert(Me.Count, MyCategory)
             MyResult = Me.Count - 1
         Else
-            MyResult = Me.IndexOf(MyCategory)
+            MyResult = Me.IndexOf(Me.Item(MyCategory.PanelID))
         End If
         Return MyResult
     End Function
@@ -153,7 +153,7 @@ Public Class CurrentMemberQueries
             Me.Insert(Me.Count, MyCategory)
             MyResult = Me.Count - 1
         Else
-            MyResult = Me.IndexOf(MyCategory)
+            MyResult = Me.IndexOf(Me.Item(MyCategory.PanelID))
         End If
         Return MyResult
     End Function

@@ -86,9 +86,8 @@ Public Class PivotStaticHierarchies
 
     ''' <summary>
     ''' A hierarchy whose unique name is already present, ignoring case, is not added again. The
-    ''' index then returned comes from IndexOf, which matches this exact object, so it is -1
-    ''' when only another object shares the name. Callers reaching the base List.Add, Insert or
-    ''' AddRange skip this check.
+    ''' index then returned is that of the hierarchy holding the name. Callers reaching the base
+    ''' List.Add, Insert or AddRange skip this check.
     ''' </summary>
     Public Function Add(ByVal MyCategory As PivotStaticHierarchy) As Integer
         If Me.CheckingExistingItem(MyCategory.UniqueName) = False Then
@@ -97,7 +96,7 @@ Public Class PivotStaticHierarchies
             Me.Insert(Me.Count, MyCategory)
             Add = Me.Count - 1
         Else
-            Add = IndexOf(MyCategory)
+            Add = IndexOf(Item(MyCategory.UniqueName))
         End If
     End Function
 

@@ -13,7 +13,7 @@ Public Class PivotStaticLevels
        Public Function Add(ByVal MyCategory As PivotStaticLevel) As Integer
            Dim CatPosition As Integer
            If CheckingExistingItem(MyCategory.UniqueName) = True Then
-               CatPosition = IndexOf(MyCategory)
+               CatPosition = IndexOf(Item(MyCategory.UniqueName))
            Else
                ' Inserting at Count appends, so the new position is Count - 1.
                Insert(Count, MyCategory)

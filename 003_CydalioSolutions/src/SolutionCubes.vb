@@ -8,8 +8,8 @@ Public Class SolutionCubes
             Me.Insert(Me.Count, MyCategory)
             intKey = Me.Count - 1
         Else
-            ' A duplicate name is not added; the index of the passed instance is returned instead.
-            intKey = Me.IndexOf(MyCategory)
+            ' A duplicate name is not added; the index of the cube that holds that name is returned.
+            intKey = Me.IndexOf(Me.Item(MyCategory.Name))
         End If
 
         Return intKey
@@ -29,7 +29,7 @@ Public Class SolutionCubes
                 Me.Insert(Me.Count, MyCategory)
                 intKey = Me.Count - 1
             Else
-                intKey = Me.IndexOf(MyCategory)
+                intKey = Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             Me.Insert(Me.Count, MyCategory)

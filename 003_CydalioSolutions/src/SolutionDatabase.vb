@@ -154,7 +154,7 @@ Public Class SolutionDatabases
         If Not CheckingExistingItem(MyCategory.Name()) Then
             Me.Insert(Me.Count(), MyCategory)
         Else
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.Name()))
         End If
 
         Return Me.Count() - 1
@@ -166,7 +166,7 @@ Public Class SolutionDatabases
             If Not CheckingExistingItem(MyCategory.Name()) Then
                 Me.Insert(Me.Count(), MyCategory)
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name()))
             End If
         Else
             ' Without the check, duplicates are appended.

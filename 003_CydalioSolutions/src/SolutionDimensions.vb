@@ -10,7 +10,7 @@ Public Class SolutionDimensions
             Insert(Me.Count, MyCategory)
             Add = Me.Count - 1
         Else
-            Add = IndexOf(MyCategory)
+            Add = IndexOf(Item(MyCategory.Name))
             Exit Function
         End If
     End Function
@@ -24,7 +24,7 @@ Public Class SolutionDimensions
                 Insert(Me.Count, MyCategory)
                 Add = Me.Count - 1
             Else
-                Add = IndexOf(MyCategory)
+                Add = IndexOf(Item(MyCategory.Name))
                 Exit Function
             End If
         Else

@@ -10,8 +10,8 @@ Public Class SolutionGraphColorSchemas
             Me.Insert(Me.Count, MyCategory)
             Return Me.Count - 1
         Else
-            ' IndexOf matches by the schema's own equality, not by name.
-            Return Me.IndexOf(MyCategory)
+            ' The index is that of the schema holding the name.
+            Return Me.IndexOf(Me.Item(MyCategory.Name))
         End If
     End Function
 
@@ -21,7 +21,7 @@ Public Class SolutionGraphColorSchemas
                 Me.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False, names may repeat, and Item returns the first.

@@ -15,9 +15,9 @@ Public Class SolutionHierarchies
             MyBase.Insert(Me.Count, MyCategory)
             Return Me.Count - 1
         Else
-            ' A hierarchy whose name is already present is not inserted again; the index comes
-            ' from IndexOf on the passed instance.
-            Return Me.IndexOf(MyCategory)
+            ' A hierarchy whose name is already present is not inserted again; the index is that
+            ' of the hierarchy holding the name.
+            Return Me.IndexOf(Me.Item(MyCategory.Name))
         End If
     End Function
 
@@ -29,7 +29,7 @@ Public Class SolutionHierarchies
                 MyBase.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.IndexOf(MyCategory)
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             ' With MyCheck False, duplicate names are allowed, and lookup by name returns only

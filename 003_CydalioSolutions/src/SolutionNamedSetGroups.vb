@@ -7,7 +7,7 @@ Public Overloads Function Add(ByVal MyCategory As SolutionNamedSetGroup) As Inte
         MyBase.Insert(Me.Count, MyCategory)
         Return Me.Count - 1
     Else
-        Return Me.IndexOf(MyCategory)
+        Return Me.IndexOf(Me.Item(MyCategory.Name))
     End If
 End Function
 
@@ -17,7 +17,7 @@ Public Overloads Function Add(ByVal MyCategory As SolutionNamedSetGroup, ByVal M
             MyBase.Insert(Me.Count, MyCategory)
             Return Me.Count - 1
         Else
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.Name))
         End If
     Else
         MyBase.Insert(Me.Count, MyCategory)

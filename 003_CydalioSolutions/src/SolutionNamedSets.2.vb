@@ -12,9 +12,8 @@ Public Class SolutionNamedSets : Inherits List(Of SolutionNamedSet)
             MyBase.Insert(MyBase.Count, MyCategory)
             Add = MyBase.Count - 1
         Else
-            ' On a name match nothing is added; the index comes from IndexOf on this object, not a
-            ' lookup by name.
-            Add = MyBase.IndexOf(MyCategory)
+            ' On a name match nothing is added; the index is that of the entry holding the name.
+            Add = MyBase.IndexOf(Me.Item(MyCategory.Name))
         End If
 
     End Function
@@ -30,7 +29,7 @@ Public Class SolutionNamedSets : Inherits List(Of SolutionNamedSet)
             MyBase.Insert(MyBase.Count, MyCategory)
             Add = MyBase.Count - 1
         Else
-            Add = MyBase.IndexOf(MyCategory)
+            Add = MyBase.IndexOf(Me.Item(MyCategory.Name))
         End If
     End Function
     Public Overridable Function CheckingExistingItem(ByVal Key As String) As Boolean

@@ -12,7 +12,7 @@ Public Class SolutionSets
 
     ''' <summary>
     ''' Always checks for duplicates. When the name already exists, nothing is added and the index
-    ''' of this object in the list is returned.
+    ''' of the set that holds that name is returned.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As SolutionSet) As Integer
 
@@ -25,7 +25,7 @@ Public Class SolutionSets
             Me.Insert(Me.Count, MyCategory)
             MyIndex = Me.Count - 1
         Else
-            MyIndex = Me.IndexOf(MyCategory)
+            MyIndex = Me.IndexOf(Me.Item(MyCategory.Name))
         End If
 
         Return MyIndex
@@ -55,7 +55,7 @@ Public Class SolutionSets
                 Me.Insert(Me.Count, MyCategory)
                 MyIndex = Me.Count - 1
             Else
-                MyIndex = Me.IndexOf(MyCategory)
+                MyIndex = Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         End If
 

@@ -6,7 +6,7 @@ Public Class SolutionPivotStyles
             Insert(Count, MyCategory)
             Return Count - 1
         End If
-        Return IndexOf(MyCategory)
+        Return IndexOf(Item(MyCategory.Name))
     End Function
 
     ''' <summary>
@@ -16,7 +16,7 @@ Public Class SolutionPivotStyles
     Public Shadows Function Add(ByVal MyCategory As SolutionPivotStyle, ByVal MyCheck As Boolean) As Integer
         If MyCheck = True Then
             If CheckingExistingItem(MyCategory.Name) Then
-                Return IndexOf(MyCategory)
+                Return IndexOf(Item(MyCategory.Name))
             End If
         End If
         Insert(Count, MyCategory)

@@ -4,7 +4,7 @@ Public Class SolutionServers
 
     ''' <summary>
     ''' A server whose name matches an existing one, ignoring case, is not added. The result is then
-    ''' IndexOf for the object passed in, which is -1 when another instance holds that name.
+    ''' the index of the server that holds that name.
     ''' </summary>
     Overloads Function Add(ByVal MyCategory As SolutionServer) As Integer
 
@@ -13,7 +13,7 @@ Public Class SolutionServers
             Return Me.Count - 1
         End If
 
-        Return Me.IndexOf(MyCategory)
+        Return Me.IndexOf(Me.Item(MyCategory.Name))
 
     End Function
 
@@ -28,7 +28,7 @@ Public Class SolutionServers
                 Return Me.Count - 1
             End If
 
-            Return Me.IndexOf(MyCategory)
+            Return Me.IndexOf(Me.Item(MyCategory.Name))
 
         End If
 

@@ -10,7 +10,7 @@ Public Class SolutionSubQueries
     If Not Me.CheckingExistingItem(MyCategory.Name) Then
       Me.Insert(Me.Count, MyCategory)
     Else
-      Return Me.IndexOf(MyCategory)
+      Return Me.IndexOf(Me.Item(MyCategory.Name))
     End If
     Return Me.Count - 1
 
@@ -27,7 +27,7 @@ Public Class SolutionSubQueries
       If Not Me.CheckingExistingItem(MyCategory.Name) Then
         Me.Insert(Me.Count, MyCategory)
       Else
-        Return Me.IndexOf(MyCategory)
+        Return Me.IndexOf(Me.Item(MyCategory.Name))
       End If
     End If
     Return Me.Count - 1

@@ -17,7 +17,7 @@ Public Class Solutions
             ' entries become 4 and 3 is returned.
             intIndex = Count - 1
         Else
-            intIndex = MyBase.IndexOf(MyCategory)
+            intIndex = MyBase.IndexOf(Me.Item(MyCategory.DisplayLocation))
         End If
         Return intIndex
     End Function
@@ -71,7 +71,7 @@ Public Class SolutionFolders
             Insert(Count, MyCategory)
             intIndex = Count - 1
         Else
-            intIndex = MyBase.IndexOf(MyCategory)
+            intIndex = MyBase.IndexOf(Me.Item(MyCategory.DisplayLocation))
         End If
         Return intIndex
     End Function
