@@ -11,7 +11,7 @@ Public Class SolutionSubQueryGroups
         If Me.CheckingExistingItem(MyCategory.Name) = False Then
             Insert(Count, MyCategory)
         Else
-            Return IndexOf(MyCategory)
+            Return FindIndex(Function(tmpItem) tmpItem.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
         End If
         Return Count - 1
     End Function
@@ -26,7 +26,7 @@ Public Class SolutionSubQueryGroups
             If CheckingExistingItem(MyCategory.Name) = False Then
                 Insert(Count, MyCategory)
             Else
-                Return IndexOf(MyCategory)
+                Return FindIndex(Function(tmpItem) tmpItem.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
             End If
         Else
             Insert(Count, MyCategory)
