@@ -85,7 +85,7 @@ Public Class PivotParameterSubstitutionList
             Dim vReturn As Integer = Me.Count - 1
             Return vReturn
         End If
-        Dim vIndex As Integer = MyBase.IndexOf(MyCategory)
+        Dim vIndex As Integer = MyBase.IndexOf(Me.Item(MyCategory.KeyName))
         Return vIndex
     End Function
     Public Overloads Function Add(ByVal MyCategory As PivotParameterSubstitutionItem, ByVal MyCheck As Boolean) As Integer
@@ -99,7 +99,7 @@ Public Class PivotParameterSubstitutionList
                 Dim vReturn As Integer = Me.Count - 1
                 Return vReturn
             End If
-            Dim vIndex As Integer = MyBase.IndexOf(MyCategory)
+            Dim vIndex As Integer = MyBase.IndexOf(Me.Item(MyCategory.KeyName))
             Return vIndex
         End If
         ' With MyCheck set to False, the item is appended even if its key is already in the list.
