@@ -268,7 +268,7 @@ Public Class CPComponent
     Protected Overloads Overridable Function DoubleToInt(ByVal value As Double) As Integer
         ' Decimal.Floor rounds toward negative infinity, so 2.7 gives 2 and -2.7 gives -3, unlike
         ' CInt, which rounds to the nearest integer.
-        Return CInt(Decimal.Floor(Decimal.Parse(value.ToString())))
+        Return CInt(Decimal.Floor(Decimal.Parse(value.ToString(), Globalization.NumberStyles.Float)))
     End Function
 
     ''' <summary>
@@ -282,27 +282,27 @@ Public Class CPComponent
 
         'Top left set of lines
         'Solid line across the top
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.Width - 1, MyRectangle.Y)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.Right - 1, MyRectangle.Y)
         'Solid line down the left
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.X, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.X, MyRectangle.Bottom - 1)
 
         'Inner lines of the top left
         'Solid line across the top
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.Width - 1, MyRectangle.Y + 1)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.Right - 1, MyRectangle.Y + 1)
         'Solid line down the left
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.X + 1, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.X + 1, MyRectangle.Bottom - 1)
 
         'Inner lines of the bottom right
         'Bottom line
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLight, MyRectangle.X + 1, MyRectangle.Height - 2, MyRectangle.Width - 2, MyRectangle.Height - 2)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLight, MyRectangle.X + 1, MyRectangle.Bottom - 2, MyRectangle.Right - 2, MyRectangle.Bottom - 2)
         'Right Line
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLight, MyRectangle.Width - 2, MyRectangle.Y + 1, MyRectangle.Width - 2, MyRectangle.Height - 2)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLight, MyRectangle.Right - 2, MyRectangle.Y + 1, MyRectangle.Right - 2, MyRectangle.Bottom - 2)
 
         'Bottom Right set of lines
         'Bottom line
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, MyRectangle.X, MyRectangle.Height - 1, MyRectangle.Width - 1, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, MyRectangle.X, MyRectangle.Bottom - 1, MyRectangle.Right - 1, MyRectangle.Bottom - 1)
         'Right Line
-        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, MyRectangle.Width - 1, MyRectangle.Y, MyRectangle.Width - 1, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(System.Drawing.SystemPens.ControlLightLight, MyRectangle.Right - 1, MyRectangle.Y, MyRectangle.Right - 1, MyRectangle.Bottom - 1)
     End Sub
 
     ''' <summary>
@@ -341,7 +341,7 @@ Public Class CPComponent
     ''' <remarks></remarks>
     <Description("The primary background color used to display text and graphics in the control."), _
     Category("CPComponent"), _
-    DefaultValue(GetType(System.Drawing.Color), "Window")> Public Property BackColor1() As System.Drawing.Color
+    DefaultValue(GetType(System.Drawing.Color), "Control")> Public Property BackColor1() As System.Drawing.Color
         Get
             Return mvarBackColour1
         End Get
@@ -371,7 +371,7 @@ Public Class CPComponent
     ''' <remarks></remarks>
     <Description("The secondary background color used to paint the control."), _
     Category("CPComponent"), _
-    DefaultValue(GetType(System.Drawing.Color), "Window")> Public Property BackColor2() As System.Drawing.Color
+    DefaultValue(GetType(System.Drawing.Color), "Control")> Public Property BackColor2() As System.Drawing.Color
         Get
             Return mvarBackColour2
         End Get
@@ -550,7 +550,7 @@ Public Class CPComponent
             If fChanged = True Then
                 lngOldValue = mvarCurveMode
                 mvarCurveMode = value
-                OnPropertyChanged(PropertyEnum.Curvature, lngOldValue)
+                OnPropertyChanged(PropertyEnum.CurveMode, lngOldValue)
             End If
         End Set
     End Property
@@ -632,7 +632,6 @@ Public Class CPComponent
         Set(ByVal value As String)
             Dim lngOldValue As String
 
-            mvarText = value
             lngOldValue = mvarText
             mvarText = value
             OnPropertyChanged(PropertyEnum.Text, lngOldValue)

@@ -464,7 +464,7 @@ Public Class CPPanel
         ByVal value As Double) As Integer
         ' Floors rather than rounds, so negative halves go down too: -1.5 becomes -2, and 5.5
         ' becomes 5.
-        Return Decimal.ToInt32(Decimal.Floor(Decimal.Parse(value.ToString)))
+        Return Decimal.ToInt32(Decimal.Floor(Decimal.Parse(value.ToString, Globalization.NumberStyles.Float)))
     End Function
     ''' <summary>
     ''' Draw 3D button style borders
@@ -476,21 +476,20 @@ Public Class CPPanel
         ByVal MyGraphics As Graphics, _
         ByVal MyRectangle As Rectangle)
         ' Dark lines on the top and left, with light lines on the bottom and right, give a sunken
-        ' two pixel frame. Far edges come from Width and Height rather than X + Width, so the
-        ' bounds should start at 0,0.
+        ' two pixel frame. Far edges come from Right and Bottom, so the bounds may sit at any offset.
         MyGraphics.SmoothingMode = SmoothingMode.Default
         'Outer colours
-        MyGraphics.DrawLine(SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.Width - 1, MyRectangle.Y)
-        MyGraphics.DrawLine(SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.X, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.Right - 1, MyRectangle.Y)
+        MyGraphics.DrawLine(SystemPens.ControlDark, MyRectangle.X, MyRectangle.Y, MyRectangle.X, MyRectangle.Bottom - 1)
         'Middle colours
-        MyGraphics.DrawLine(SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.Width - 1, MyRectangle.Y + 1)
-        MyGraphics.DrawLine(SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.X + 1, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.Right - 1, MyRectangle.Y + 1)
+        MyGraphics.DrawLine(SystemPens.ControlDarkDark, MyRectangle.X + 1, MyRectangle.Y + 1, MyRectangle.X + 1, MyRectangle.Bottom - 1)
         'Inner "Face" colour
-        MyGraphics.DrawLine(SystemPens.ControlLight, MyRectangle.X + 1, MyRectangle.Height - 2, MyRectangle.Width - 2, MyRectangle.Height - 2)
-        MyGraphics.DrawLine(SystemPens.ControlLight, MyRectangle.Width - 2, MyRectangle.Y + 1, MyRectangle.Width - 2, MyRectangle.Height - 2)
+        MyGraphics.DrawLine(SystemPens.ControlLight, MyRectangle.X + 1, MyRectangle.Bottom - 2, MyRectangle.Right - 2, MyRectangle.Bottom - 2)
+        MyGraphics.DrawLine(SystemPens.ControlLight, MyRectangle.Right - 2, MyRectangle.Y + 1, MyRectangle.Right - 2, MyRectangle.Bottom - 2)
         'Outer edge colours
-        MyGraphics.DrawLine(SystemPens.ControlLightLight, MyRectangle.X, MyRectangle.Height - 1, MyRectangle.Width - 1, MyRectangle.Height - 1)
-        MyGraphics.DrawLine(SystemPens.ControlLightLight, MyRectangle.Width - 1, MyRectangle.Y, MyRectangle.Width - 1, MyRectangle.Height - 1)
+        MyGraphics.DrawLine(SystemPens.ControlLightLight, MyRectangle.X, MyRectangle.Bottom - 1, MyRectangle.Right - 1, MyRectangle.Bottom - 1)
+        MyGraphics.DrawLine(SystemPens.ControlLightLight, MyRectangle.Right - 1, MyRectangle.Y, MyRectangle.Right - 1, MyRectangle.Bottom - 1)
     End Sub
 #End Region
 #Region " Enums "
