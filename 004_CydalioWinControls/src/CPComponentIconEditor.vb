@@ -48,9 +48,14 @@ Friend Class CPComponentIconEditor
    ''' </summary>
    ''' <param name="e">Paint event arguments</param>
    Public Overrides Sub PaintValue(ByVal e As PaintValueEventArgs)
+      ' Use the image list of the component being painted, when the context names one
+      If (Not e.Context Is Nothing) AndAlso (TypeOf e.Context.Instance Is CPComponent) Then
+         il = CType(e.Context.Instance, CPComponent).ImageList
+      End If
+
       ' Make sure we aren't trying to draw before loading an image list
       If (il Is Nothing) Then
-         ' il is assigned only in GetEditStyle, so until the property has been edited once the
+         ' il is assigned from the painted component or in GetEditStyle; without either the
          ' grid shows no image.
          Return
       End If
@@ -87,7 +92,9 @@ Friend Class CPComponentIconEditor
    Public Overrides Function GetEditStyle(ByVal context As ITypeDescriptorContext) As UITypeEditorEditStyle
 
       '-- First, load our image list for later use
-      il = CType(context.Instance, CPComponent).ImageList
+      If (Not context Is Nothing) AndAlso (TypeOf context.Instance Is CPComponent) Then
+         il = CType(context.Instance, CPComponent).ImageList
+      End If
 
       ' Return however the ImageEditor wants
       Return imageEditor.GetEditStyle(context)
