@@ -771,7 +771,7 @@ Partial Public Class CPHeader
         Dim MyTop As Integer
 
         Using MyBrush As New SolidBrush(Me.mvarForeColor)
-            Dim MyFormat As New StringFormat
+            Using MyFormat As New StringFormat
             ' NoWrap keeps the caption on one line and EllipsisCharacter trims any overflow.
             ' HotkeyPrefix.Show turns "&" into an underlined mnemonic, so a literal ampersand
             ' needs "&&".
@@ -791,6 +791,7 @@ Partial Public Class CPHeader
             Else
                 g.DrawString(Me.mvarText, Me.mvarFont, MyBrush, MyTextRectangle, MyFormat)
             End If
+            End Using
         End Using
     End Sub
 
@@ -915,6 +916,7 @@ Partial Public Class CPHeader
 
         ' Get the image first and then Text later
         If (Me.mvarImageBounds.Width > 0) Then Me.DrawPicture(e.Graphics)
+        MySGC.Dispose()
         ' This overload draws no background fill and no busy or error markers.
         If (Me.mvarTextBounds.Width > 0) Then Me.DrawText(e.Graphics)
 
