@@ -230,8 +230,8 @@ Imports C1.Win.C1SuperTooltip
 #Region "Events"
 
     ''' <summary>
-    ''' Clearing only calls RemoveHeader on each header. The PropertyChanged handler is detached
-    ''' only in OnHeaderRemoving.
+    ''' Clearing calls RemoveHeader on each header and detaches its PropertyChanged handler, as
+    ''' OnHeaderRemoving does.
     ''' </summary>
     Protected Overridable Sub OnHeadersClearing()
         If mvarCPHeaders.Count <= 0 Then Exit Sub
@@ -239,6 +239,7 @@ Imports C1.Win.C1SuperTooltip
         Dim tsp As CPHeader
 
         For Each tsp In mvarCPHeaders
+            RemoveHandler tsp.PropertyChanged, AddressOf OnPagePropertyChanged
             RemoveHeader(tsp)
         Next
     End Sub
@@ -361,6 +362,8 @@ Imports C1.Win.C1SuperTooltip
         flag = Controls.Count = 0
         If flag Then
             DrawEmptyPanelText(MyPaintEventArgs.Graphics)
+        ElseIf OperationText.Length > 0 Then
+            DrawOperationText(MyPaintEventArgs.Graphics)
         End If
 
         flag = mvarDrawBorder
@@ -401,8 +404,10 @@ Imports C1.Win.C1SuperTooltip
                 MyHeader = CType(MyEnumerator.Current, CPHeader)
                 MyClipRectangle = MyHeader.DrawBounds
                 'Set the clip region
-                MyPaintEventArgs.Graphics.Clip = New Region(MyClipRectangle)
-                MyHeader.InvokePaint(MyPaintEventArgs)
+                Using MyClipRegion As New Region(MyClipRectangle)
+                    MyPaintEventArgs.Graphics.Clip = MyClipRegion
+                    MyHeader.InvokePaint(MyPaintEventArgs)
+                End Using
             End While
         Finally
             ' The enumerator is disposed only if it implements IDisposable. This mirrors what
@@ -413,9 +418,9 @@ Imports C1.Win.C1SuperTooltip
 
     Protected Overridable Sub DrawEmptyPanelText(ByVal MyGraphics As Graphics)
         Dim MyBrush As SolidBrush
-        Dim MyFont As Font
+        Dim MyFont As Font = Nothing
         Dim TextLayout As RectangleF
-        Dim MyDrawStringTextFormat As StringFormat
+        Dim MyDrawStringTextFormat As StringFormat = Nothing
         Dim MyTextSize As SizeF
         Dim NewOriginX As Integer
         Dim NewOriginY As Integer
@@ -435,22 +440,23 @@ Imports C1.Win.C1SuperTooltip
             MyDrawStringTextFormat.Alignment = StringAlignment.Near
             MyDrawStringTextFormat.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Show
 
-            NewOriginX = mvarPanelAreaRect.X + CInt(mvarPanelAreaRect.Width / 2) - CInt(MyFont.Height / 2)
-            NewOriginY = mvarPanelAreaRect.Y + CInt(mvarPanelAreaRect.Height / 2) - CInt(MyFont.Height / 2)
             MyTextSize = MyGraphics.MeasureString("Panel is Empty", MyFont)
-            TextLayout = New RectangleF(mvarPanelAreaRect.X + NewOriginX - CInt(MyTextSize.Width), NewOriginY, mvarPanelAreaRect.Width, mvarPanelAreaRect.Height)
+            NewOriginX = mvarPanelAreaRect.X + CInt(mvarPanelAreaRect.Width / 2) - CInt(MyTextSize.Width / 2)
+            NewOriginY = mvarPanelAreaRect.Y + CInt(mvarPanelAreaRect.Height / 2) - CInt(MyFont.Height / 2)
+            TextLayout = New RectangleF(NewOriginX, NewOriginY, mvarPanelAreaRect.Width, mvarPanelAreaRect.Height)
             MyGraphics.DrawString("Panel is Empty", MyFont, MyBrush, TextLayout, MyDrawStringTextFormat)
         Finally
             If MyBrush IsNot Nothing Then MyBrush.Dispose()
-
+            If MyFont IsNot Nothing Then MyFont.Dispose()
+            If MyDrawStringTextFormat IsNot Nothing Then MyDrawStringTextFormat.Dispose()
         End Try
 
     End Sub
 
     Protected Overridable Sub DrawOperationText(ByVal MyGraphics As Graphics)
         Dim MyBrush As New SolidBrush(Color.Black)
-        Dim MyFont As Font
-        Dim MyDrawStringTextFormat As StringFormat
+        Dim MyFont As Font = Nothing
+        Dim MyDrawStringTextFormat As StringFormat = Nothing
         Dim MyTextSize As SizeF
         Dim TextLayoutRectangle As RectangleF
         Dim BackgroundLayoutRectangle As RectangleF
@@ -474,8 +480,8 @@ Imports C1.Win.C1SuperTooltip
             ' The background is padded 5 pixels on each side and 10 overall. For example, text
             ' measuring 80 by 13 gives a 90 by 23 box starting 5 pixels left of the text, with
             ' the text drawn 5 pixels below the box top.
-            BackgroundLayoutRectangle = New RectangleF(mvarPanelAreaRect.X + NewOriginX - CInt(MyTextSize.Width) - 5, NewOriginY, CInt(MyTextSize.Width) + 10, CInt(MyTextSize.Height) + 10)
-            TextLayoutRectangle = New RectangleF(mvarPanelAreaRect.X + NewOriginX - CInt(MyTextSize.Width), NewOriginY + 5, CInt(MyTextSize.Width), CInt(MyTextSize.Height))
+            BackgroundLayoutRectangle = New RectangleF(NewOriginX - 5, NewOriginY, CInt(MyTextSize.Width) + 10, CInt(MyTextSize.Height) + 10)
+            TextLayoutRectangle = New RectangleF(NewOriginX, NewOriginY + 5, CInt(MyTextSize.Width), CInt(MyTextSize.Height))
 
             ' The background box is filled in the control's back colour so the text covers
             ' whatever was painted beneath it.
@@ -490,6 +496,8 @@ Imports C1.Win.C1SuperTooltip
             MyGraphics.DrawString(OperationText, MyFont, MyBrush, TextLayoutRectangle, MyDrawStringTextFormat)
         Finally
             If MyBrush IsNot Nothing Then MyBrush.Dispose()
+            If MyFont IsNot Nothing Then MyFont.Dispose()
+            If MyDrawStringTextFormat IsNot Nothing Then MyDrawStringTextFormat.Dispose()
         End Try
 
     End Sub
@@ -541,16 +549,17 @@ Imports C1.Win.C1SuperTooltip
             Return mvarOperationText
         End Get
         Set(ByVal Value As String)
-            Dim MyGraphics As Graphics
+            Dim MyGraphics As Graphics = Nothing
             Dim MyControl As Control
             Dim flag As Boolean
             mvarOperationText = Value
+            Try
 
             flag = Not String.IsNullOrEmpty(Value)
             If flag Then
                 ' The operation or empty text is drawn straight onto the control, outside
-                ' OnPaint. DoPaint never calls DrawOperationText, so this text stays only
-                ' until the next repaint.
+                ' OnPaint. DoPaint draws the operation text again on each repaint while
+                ' child controls are present.
                 MyGraphics = CreateGraphics()
                 If MyGraphics Is Nothing Then Exit Property
 
@@ -584,6 +593,9 @@ Imports C1.Win.C1SuperTooltip
                     MyControl.Visible = True
                 Next
             End If
+            Finally
+                If MyGraphics IsNot Nothing Then MyGraphics.Dispose()
+            End Try
         End Set
     End Property
 #End Region
@@ -833,8 +845,8 @@ Imports C1.Win.C1SuperTooltip
                             MyButtonArea = MyCPHeader.DrawBounds
                             ' The event point is the click shifted by the header origin. For
                             ' example, bounds at (10, 0) and a click at (30, 5) give (40, 5).
-                            ' The popup below is shown at that same point, converted to screen
-                            ' space.
+                            ' The popup below is shown at the click point itself, converted to
+                            ' screen space.
                             X = MyButtonArea.X + e.X
                             Y = MyButtonArea.Y + e.Y
 
@@ -847,7 +859,7 @@ Imports C1.Win.C1SuperTooltip
 
                                 If flag Then
                                     'Calculate Point
-                                    MyPoint = New Point(X, Y)
+                                    MyPoint = New Point(e.X, e.Y)
                                     MyCPHeader.PopupMenu.Show(PointToScreen(MyPoint))
                                 End If
                             End If

@@ -42,7 +42,7 @@ Public Class CPPanelView
         End If
         ' Replaces any existing clip, so later drawing with this Graphics is limited to the draw
         ' bounds.
-        e.Graphics.Clip = New Region(myDrawRectangle)
+        e.Graphics.SetClip(myDrawRectangle)
         If mvarGradientMode = LinearGradientMode.None Then
             ' With no gradient, both ends get the same colour, giving a flat fill. Vertical is
             ' passed only because the brush needs a direction.

@@ -110,6 +110,7 @@ Partial Public Class CPTabControl
             Next ctp
 
         End If
+        g.Dispose()
 
     End Sub
 
@@ -200,6 +201,7 @@ Partial Public Class CPTabControl
             Next ctp
 
         End If
+        g.Dispose()
 
     End Sub
 
