@@ -223,7 +223,7 @@ Public Class CPPanel
             If mvarCurveMode <> Value Then
                 Dim MyOldValue As Object = mvarCurveMode
                 mvarCurveMode = Value
-                OnPropertyChanged(6, MyOldValue)
+                OnPropertyChanged(7, MyOldValue)
             End If
         End Set
     End Property
@@ -269,6 +269,7 @@ Public Class CPPanel
                 Me.Invalidate()
             Else
                 mvarImage = Nothing
+                Me.Invalidate()
             End If
         End Set
     End Property
