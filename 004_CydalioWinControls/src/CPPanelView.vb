@@ -19,6 +19,7 @@ Public Class CPPanelView
     ''' Repaints the whole control, because the draw and text bounds depend on the size.
     ''' </summary>
     Protected Overloads Overrides Sub OnResize(ByVal eventargs As System.EventArgs)
+        MyBase.OnResize(eventargs)
         Invalidate()
     End Sub
     Public Overloads Overrides Sub DoPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
@@ -126,6 +127,7 @@ Public Class CPPanelView
         Dim myBrush As New SolidBrush(myColor)
 
         Dim myTextFormat As New System.Drawing.StringFormat
+        Try
         ' NoClip lets text run past the rectangle. Any clip already set on the Graphics still
         ' applies.
         myTextFormat.FormatFlags = StringFormatFlags.NoClip
@@ -150,7 +152,10 @@ Public Class CPPanelView
         Dim DrawRectangle As New System.Drawing.RectangleF(mvarTextBounds.X, myY, mvarTextBounds.Width, mvarTextBounds.Height)
 
         g.DrawString(Me.mvarPanelText, myFont, myBrush, DrawRectangle, myTextFormat)
-        myBrush.Dispose()
+        Finally
+            myBrush.Dispose()
+            myTextFormat.Dispose()
+        End Try
     End Sub
 
 #Region " Declarations "
@@ -430,8 +435,7 @@ Public Class CPPanelView
         ' Writes Key:value; pairs that ParseString reads back in any order.
         MyString = MyString & "FontFamily:" & Me.PanelFont.FontFamily.Name & ";"
         MyString = MyString & "FontSize:" & Me.PanelFont.Size.ToString & ";"
-        ' Combined styles are written as a comma-separated list that ParseString does not
-        ' recognise.
+        ' Combined styles are written as a comma-separated list.
         MyString = MyString & "FontStyle:" & Me.PanelFont.Style.ToString & ";"
         MyString = MyString & "GraphicsUnit:" & Me.PanelFont.Unit.ToString & ";"
         ' ToOle does not carry alpha, so colours restored by ParseString are opaque.
@@ -445,7 +449,7 @@ Public Class CPPanelView
         Dim MyGradientMode As LinearGradientMode
         Dim MyGraphicsUnit As System.Drawing.GraphicsUnit
         Dim MyFontFamily As String
-        Dim MyFontSize As Integer
+        Dim MyFontSize As Single
         Dim MyFontStyle As FontStyle
         Dim MyForeColor As System.Drawing.Color
         Dim MyBackColor1 As System.Drawing.Color
@@ -494,18 +498,17 @@ Public Class CPPanelView
                             strElements(lcount) = strElements(lcount).Replace("FontSize:", "")
                             strElements(lcount) = strElements(lcount).Replace(";", "")
                             If strElements(lcount) <> "" Then
-                                ' CInt throws on non-numeric text, and the Catch below then
-                                ' discards the whole string. A fractional size written by
-                                ' BuildString comes back rounded to a whole number.
-                                MyFontSize = CInt(strElements(lcount))
+                                ' CSng throws on non-numeric text, and the Catch below then
+                                ' discards the whole string.
+                                MyFontSize = CSng(strElements(lcount))
                             End If
 
                         Case strElements(lcount).Contains("FontStyle:")
                             strElements(lcount) = strElements(lcount).Replace("FontStyle:", "")
                             strElements(lcount) = strElements(lcount).Replace(";", "")
                             If strElements(lcount) <> "" Then
-                                ' Only single style names match. A combined style written as
-                                ' "Bold, Italic" matches none, so the default style is kept.
+                                ' A combined style written as "Bold, Italic" is parsed as a
+                                ' list. Unrecognised text keeps the default style.
                                 Select Case strElements(lcount).ToUpper
                                     Case FontStyle.Bold.ToString.ToUpper
                                         MyFontStyle = FontStyle.Bold
@@ -517,6 +520,11 @@ Public Class CPPanelView
                                         MyFontStyle = FontStyle.Strikeout
                                     Case FontStyle.Underline.ToString.ToUpper
                                         MyFontStyle = FontStyle.Underline
+                                    Case Else
+                                        Try
+                                            MyFontStyle = CType([Enum].Parse(GetType(FontStyle), strElements(lcount), True), FontStyle)
+                                        Catch MyStyleException As ArgumentException
+                                        End Try
                                 End Select
                             End If
 
@@ -590,9 +598,8 @@ Public Class CPPanelView
             ' Nothing is applied until every element has parsed, so a bad value anywhere leaves
             ' the panel as it was.
             MyFont = New Font(MyFontFamily, MyFontSize, MyFontStyle, MyGraphicsUnit)
-            ' This assigns the field directly and does not call DefinePanelFont, so mvarTextHeight
-            ' and the image gap values keep their old values.
-            Me.mvarPanelFont = MyFont
+            ' DefinePanelFont also recomputes mvarTextHeight and the image gap values.
+            DefinePanelFont(MyFont)
             Me.mvarBackColour1 = MyBackColor1
             Me.mvarBackColour2 = MyBackColor2
             Me.mvarPanelForeColor = MyForeColor
