@@ -185,7 +185,7 @@ Imports C1.Win.C1SuperTooltip
             End If
 
             If flag Then
-                mvarDefaultFont = Value Is SystemInformation.MenuFont
+                mvarDefaultFont = Value.Equals(SystemInformation.MenuFont)
                 DefineFont(Value)
 
                 Recalculate()

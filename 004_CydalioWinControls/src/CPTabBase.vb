@@ -490,7 +490,7 @@ Public Class CPTabBase
             ' even when it has the same face and size.
             MyFontHasChanged = (Not (Value Is MyBase.Font))
             If MyFontHasChanged Then
-                mvarDefaultFont = (Value Is SystemInformation.MenuFont)
+                mvarDefaultFont = Value.Equals(SystemInformation.MenuFont)
                 DefineFont(Value)
                 Recalculate()
                 Invalidate()
@@ -575,7 +575,7 @@ Public Class CPTabBase
     End Property
 
     <Category("CPTabBase"), _
-    DefaultValue(False)> _
+    DefaultValue(True)> _
     Public Overridable Property RecordFocus() As Boolean
         Get
             Return mvarRecordFocus
