@@ -15,8 +15,8 @@ Partial Public Class CPTabControl
 
         ' Runs once per page, because Shown is set below even when the control is not a form.
         If Not MyPage.Shown Then
-            ' Exact type match: an instance of a class derived from Form does not pass this test.
-            If MyControl.GetType Is GetType(System.Windows.Forms.Form) Then
+            ' Type test: an instance of a class derived from Form also passes this test.
+            If TypeOf MyControl Is System.Windows.Forms.Form Then
                 Dim MyForm As Form = CType(MyControl, Form)
                 If MyForm IsNot Nothing AndAlso MyForm.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font Then
                     CPControlBase.ShowChildControls(MyControl)
