@@ -187,6 +187,8 @@ Partial Public Class CPTabControl
 		End If
 
 		brush.Dispose()
+		format.Dispose()
+		If bold Then textFont.Dispose()
 
 	End Sub
 	''' <summary>
