@@ -229,6 +229,7 @@ Partial Public Class CPTabControl
         End With
         g.DrawString(page.Text, CPHeaderFont, brushForHeader, rectTab, d)
         brushForHeader.Dispose()
+        d.Dispose()
 
 
     End Sub

@@ -112,28 +112,36 @@ Partial Public Class CPTabControl
                 Case 0, 3
                     ' Each page's BackColor is reset to the schema's panel colour on every paint.
                     MyPage.BackColor = BluePanelColor()
-                    e.Graphics.FillRectangle(New SolidBrush(BlueTabColor()), MyRectTab)
+                    Using brTab As New SolidBrush(BlueTabColor())
+                        e.Graphics.FillRectangle(brTab, MyRectTab)
+                    End Using
                     Using penLight As New Pen(BlueBorderColor())
                         e.Graphics.DrawRectangle(penLight, MyRectTab)
                     End Using
 
                 Case 1, 4
                     MyPage.BackColor = OlivePanelColor()
-                    e.Graphics.FillRectangle(New SolidBrush(OliveTabColor()), MyRectTab)
+                    Using brTab As New SolidBrush(OliveTabColor())
+                        e.Graphics.FillRectangle(brTab, MyRectTab)
+                    End Using
                     Using penBorder As New Pen(OliveBorderColor())
                         e.Graphics.DrawRectangle(penBorder, MyRectTab)
                     End Using
 
                 Case 2, 5
                     MyPage.BackColor = SilverPanelColor()
-                    e.Graphics.FillRectangle(New SolidBrush(SilverTabColor()), MyRectTab)
+                    Using brTab As New SolidBrush(SilverTabColor())
+                        e.Graphics.FillRectangle(brTab, MyRectTab)
+                    End Using
                     Using penBorderHot As New Pen(SilverBorderColor())
                         e.Graphics.DrawRectangle(penBorderHot, MyRectTab)
                     End Using
 
                 Case Else
                     MyPage.BackColor = BluePanelColor()
-                    e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), MyRectTab)
+                    Using brTab As New SolidBrush(Me.BackColor)
+                        e.Graphics.FillRectangle(brTab, MyRectTab)
+                    End Using
                     ' Unknown schemas get a raised 3D frame instead of a pen outline.
                     ControlPaint.DrawBorder3D(e.Graphics, MyRectTab, Border3DStyle.RaisedInner)
 
@@ -265,6 +273,7 @@ Partial Public Class CPTabControl
         MyBrush = New SolidBrush(MyTextColor)
 
         MyStringFormat = New StringFormat
+        Try
         ' Captions stay on one line, and a caption that is too long ends in an ellipsis within the
         ' width to xMax.
         MyStringFormat.FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
@@ -295,7 +304,11 @@ Partial Public Class CPTabControl
             g.DrawString(MyPage.Text, MyFont, MyBrush, MyTextRect, MyStringFormat)
         End If
 
-        MyBrush.Dispose()
+        Finally
+            MyBrush.Dispose()
+            MyStringFormat.Dispose()
+            If MyFont IsNot MyBase.Font Then MyFont.Dispose()
+        End Try
 
     End Sub
 

@@ -196,8 +196,10 @@ Partial Public Class CPTabControl
 
                 g.DrawString(MyPage.Text, Font1, BrushNormal, rect, sf)
             End If
+            sf.Dispose()
         Finally
             If Not BrushNormal Is Nothing Then BrushNormal.Dispose()
+            If Font1 IsNot Me.Font Then Font1.Dispose()
         End Try
 
 

@@ -295,8 +295,9 @@ End Property
 
         ' Draw the text.
         g.DrawString(Me.Caption, _Font, _brush, _drawRect, _Format)
-        ' Only the brush made here is disposed; the font is the control's own and stays in use.
+        ' The brush and format made here are disposed; the font is the control's own and stays in use.
         _brush.Dispose()
+        _Format.Dispose()
     End Sub
     ''' <summary>
     ''' Draws nothing when img is Nothing. An enabled control draws the copy with its top-left at
