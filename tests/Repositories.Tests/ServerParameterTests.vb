@@ -19,6 +19,16 @@ Public Class ServerParameterTests
         Assert.Equal("Data Source=SRV1; Initial Catalog=Reports; Persist Security Info=True;User ID=ann; Password=pw; ", Server.ConnectionString)
     End Sub
 
+    ' A logon password holding a semicolon reaches SqlClient as one value.
+    <Fact>
+    Public Sub APasswordWithASemicolonStaysOneValueInTheConnectionString()
+        Dim Server As CPServer = CPServer.GetServer(ServerEnum.MSSqlServer)
+        Server.SetUserCredentials("SRV1", "Reports", "ann", "pw;2", UserLogonMode.Registered)
+        Dim Parsed As New SqlConnectionStringBuilder(Server.ConnectionString)
+        Assert.Equal("ann", Parsed.UserID)
+        Assert.Equal("pw;2", Parsed.Password)
+    End Sub
+
     ' The stored procedure calls build each parameter as name, SQL type, size, direction and value;
     ' CPSqlServer hands it to SqlClient through GetSQLParameter and reads outputs back by name.
     <Fact>
