@@ -13,6 +13,22 @@ Public Class PanelHeaderTests
         Public Sub ReleaseAt(ByVal X As Integer, ByVal Y As Integer)
             OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0))
         End Sub
+        ' The columns of the dark pixels painted below the header, as {first, last}.
+        Public Function DarkColumnsBelow(ByVal MyTop As Integer) As Integer()
+            Dim MyColumns() As Integer = {-1, -1}
+            Using MyBitmap As New Bitmap(Width, Height), MyGraphics As Graphics = Graphics.FromImage(MyBitmap)
+                OnPaint(New PaintEventArgs(MyGraphics, ClientRectangle))
+                For X As Integer = 2 To Width - 3
+                    For Y As Integer = MyTop To Height - 3
+                        If MyBitmap.GetPixel(X, Y).GetBrightness() < 0.5 Then
+                            If MyColumns(0) < 0 Then MyColumns(0) = X
+                            MyColumns(1) = X
+                        End If
+                    Next
+                Next
+            End Using
+            Return MyColumns
+        End Function
     End Class
 
     Private mvarEvents As New List(Of String)
@@ -69,5 +85,25 @@ Public Class PanelHeaderTests
         End Using
 
         Assert.True(MyDark > 0, "the caption was not drawn")
+    End Sub
+
+    <Fact>
+    Public Sub TheEmptyTextIsCentredAndTheBusyTextOutlivesARepaint()
+        Dim MyPanel As New ClickedPanel()
+        Dim MyHeader As New CPHeader()
+        MyHeader.Text = "Sales"
+        MyPanel.CPHeaders.Add(MyHeader)
+        MyPanel.Size = New Size(300, 120)
+        Dim MyTop As Integer = MyHeader.DrawBounds.Bottom + 2
+
+        Dim MyColumns() As Integer = MyPanel.DarkColumnsBelow(MyTop)
+        Assert.True(MyColumns(0) > 0, "no empty text")
+        Assert.InRange(MyColumns(0) + MyColumns(1), 300 - 8, 300 + 8)
+
+        MyPanel.Controls.Add(New Label())
+        MyPanel.OperationText = "Panel is busy"
+        MyColumns = MyPanel.DarkColumnsBelow(MyTop)
+        Assert.True(MyColumns(0) > 0, "the busy text is gone")
+        Assert.InRange(MyColumns(0) + MyColumns(1), 300 - 8, 300 + 8)
     End Sub
 End Class
