@@ -92,4 +92,15 @@ Public Class SegmentationTests
         Assert.Equal(100.0, Summary.FoundSensitivity)
     End Sub
 
+    <Fact>
+    Public Sub ExpectedSplit_NeverGivesMoreItemsThanThereAre()
+        Dim Seg As Segmentation = NewSegmentation(7)
+        Seg.SegementationSimulation.SegmentNumber_A = 20
+        Seg.SegementationSimulation.SegmentNumber_B = 30
+
+        Seg.PrepareExpectedSegmentTypes()
+
+        Assert.Equal({1, 0, 0}, {Seg.ExpectedSimulation.SegmentNumber_A, Seg.ExpectedSimulation.SegmentNumber_B, Seg.ExpectedSimulation.SegmentNumber_C})
+    End Sub
+
 End Class
