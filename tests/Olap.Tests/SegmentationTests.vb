@@ -103,4 +103,14 @@ Public Class SegmentationTests
         Assert.Equal({1, 0, 0}, {Seg.ExpectedSimulation.SegmentNumber_A, Seg.ExpectedSimulation.SegmentNumber_B, Seg.ExpectedSimulation.SegmentNumber_C})
     End Sub
 
+    <Fact>
+    Public Sub Summary_LeavesTheWarningGroupEmptyWhenOneCellPassesBothCuts()
+        Dim Seg As Segmentation = NewSegmentation(90, 5, 5)
+
+        Seg.PrepareSegmentSummary()
+
+        Dim Summary As SegementationSummary = Seg.SegementationSummary
+        Assert.Equal({1, 0, 2}, {Summary.FoundFail, Summary.FoundWarning, Summary.FoundNormal})
+    End Sub
+
 End Class
