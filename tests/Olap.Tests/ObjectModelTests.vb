@@ -29,4 +29,12 @@ Public Class ObjectModelTests
         Assert.Same(MyProperties(0), MyProperties.ItemByUniqueName(MyProperties(0).UniqueName))
     End Sub
 
+    <Fact>
+    Public Sub ACalculatedMembersTooltipBreaksItsExpressionAtEachLineFeed()
+        Dim MyMember As New CalculatedMember(SalesCube().Dimensions("[Product]").Hierarchies(0).Levels("[Product].[Product].[Product]"))
+        MyMember.Expression = "[Measures].[Sales]" & vbLf & "* 2"
+        MyMember.SetToolTip()
+        Assert.Contains("[Measures].[Sales]<br/>* 2", MyMember.ShortTooltip)
+    End Sub
+
 End Class
