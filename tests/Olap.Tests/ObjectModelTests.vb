@@ -37,4 +37,12 @@ Public Class ObjectModelTests
         Assert.Contains("[Measures].[Sales]<br/>* 2", MyMember.ShortTooltip)
     End Sub
 
+    ' Greater or equal finds the year searched for; plain greater would leave it out.
+    <Fact>
+    Public Sub ASearchForYearsFromAYearOnFindsThatYearToo()
+        Dim YearLevel As Level = SalesCube().Dimensions("[Date]").Hierarchies(0).Levels.Cast(Of Level)().Single(Function(l) l.Caption = "Year")
+        Dim Conditions As New SearchConditions From {New SearchCondition(YearLevel, SearchOperatorTypeEnum.OperatorNone, SearchConditionTypeEnum.GreaterOrEqual, "2024")}
+        Assert.Equal({"2024"}, YearLevel.Cube.Members(Conditions).Cast(Of Member)().Select(Function(m) m.Caption).ToArray())
+    End Sub
+
 End Class
