@@ -63,6 +63,18 @@ Public Class PivotMdxTests
         Assert.NotEmpty(CellValues(MyCube, MyBuilder.DefaultMdx))
     End Sub
 
+    ' A top drill-down whose member carries no inner function is saved without one, and reads back.
+    <Fact>
+    Public Sub ParserFunction_ReadsBackATopDrilldownSavedWithoutAnInnerFunction()
+        Dim MyCube As Cube = SalesCube()
+        Dim MyMember As Member = MyCube.MemberFromUniqueName("[Store].[Geography].[Country].&[France]")
+        Dim MyFunction As New ParserFunction With {.FunctionName = "DrilldownMemberTop", .Tag = New PivotMember(MyMember.UniqueName, MyMember.Caption, PivotAxisIndex.AxisIndexRow, MyMember.Level)}
+        Dim MyXml As New System.Xml.XmlDocument()
+        MyXml.LoadXml(MyFunction.GetXML())
+        Dim MyRead As ParserFunction = ParserFunction.CreateInstance(MyXml.DocumentElement, MyCube, PivotAxisIndex.AxisIndexRow)
+        Assert.Equal(MyMember.UniqueName, CType(MyRead.Tag, PivotMember).UniqueName)
+    End Sub
+
     Private Shared Function SalesCube() As Cube
         Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
         Dim MyServer As Server = AdomdServer.CreateInstance("SampleCube.xml", MyError)
