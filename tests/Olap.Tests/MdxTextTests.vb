@@ -59,6 +59,23 @@ Public Class MdxTextTests
         Assert.Equal("TopCount|(|{|[Date].[Year].MEMBERS ,|[Date].[2024]||},|10, |[Measures].[Sales]|)|", Set1.GetHeirarchyCommandWithFunction())
     End Sub
 
+    ' A typed query's slicer ends where its CELL PROPERTIES clause begins.
+    <Fact>
+    Public Sub PivotData_SplitsATypedQueryIntoItsFromWhereAndCellPropertiesClauses()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Dim MyServer As Cydalio.Connectors.Olap.Server = Cydalio.Connectors.Olap.AdomdServer.CreateInstance("SampleCube.xml", MyError)
+        MyServer.Connect(MyError)
+        Dim MyPivot As New Cydalio.Olap.Data.PivotData(MyServer.Databases("Sales Sample").Cubes("Sales"), "SELECT {[Measures].[Sales Amount]} ON 0 FROM [Sales] WHERE ([Date].[2024]) CELL PROPERTIES VALUE")
+        Assert.Equal("([Date].[2024])", MyPivot.WhereClause)
+        Assert.Equal("VALUE", MyPivot.CellPropertiesClause)
+        ' A subselect's own WHERE stays in the FROM clause, and an outer one is still the slicer.
+        MyPivot = New Cydalio.Olap.Data.PivotData(MyPivot.Cube, "SELECT {[Measures].[Sales Amount]} ON 0 FROM (SELECT {[Date].[2024]} ON AXIS(0) FROM [Sales] WHERE ([Store].[France]))")
+        Assert.Equal("(SELECT {[Date].[2024]} ON AXIS(0) FROM [Sales] WHERE ([Store].[France]))", MyPivot.FromClause)
+        Assert.Equal("", MyPivot.WhereClause)
+        MyPivot = New Cydalio.Olap.Data.PivotData(MyPivot.Cube, "SELECT {[Measures].[Sales Amount]} ON 0 FROM (SELECT {[Date].[2024]} ON AXIS(0) FROM [Sales]) WHERE ([Store].[France])")
+        Assert.Equal("([Store].[France])", MyPivot.WhereClause)
+    End Sub
+
     ' A saved filter condition names its connector and operator as the enumerations declare them
     ' (OperatorLess, not one of the other names the value carries), and reads them back so.
     <Fact>
