@@ -5,7 +5,7 @@ Imports Xunit
 ''' <summary>
 ''' A report file made in a solution folder is read back from the folder with its sheet, group and
 ''' panel, and the file rewritten from report types is read back with the new sheet, group, panel
-''' and comments.
+''' and comments. A pivot parameter saved with no default or current value is read back.
 ''' </summary>
 Public Class ReportFileTests
 
@@ -49,6 +49,17 @@ Public Class ReportFileTests
         Finally
             Directory.Delete(MyDirectory, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub APivotParameterWithoutAValueIsReadBack()
+        Dim MyParameter As New PivotParameter(Nothing) With {.Name = "Measure", .Prompt = "Measure shown"}
+        Dim MyDocument As New Xml.XmlDocument()
+        MyDocument.LoadXml(MyParameter.BuildString())
+
+        Dim MyRead As New PivotParameter(Nothing)
+        Assert.True(MyRead.ParserXMLNode(MyDocument.DocumentElement))
+        Assert.Equal({"Measure", "", "", MyParameter.ID}, {MyRead.Name, MyRead.DefaultValue, MyRead.CurrentValue, MyRead.ID})
     End Sub
 
 End Class
