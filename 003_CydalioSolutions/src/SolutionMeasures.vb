@@ -15,7 +15,7 @@ Public Class SolutionMeasures
             Index = Count - 1
             Return Index
         Else
-            Dim Index As Integer = Me.FindIndex(Function(M As SolutionMeasure) M.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
+            Dim Index As Integer = Me.IndexOf(Me.Item(MyCategory.Name))
             Return Index
         End If
     End Function
@@ -31,7 +31,7 @@ Public Class SolutionMeasures
                 Index = Count - 1
                 Return Index
             Else
-                Dim Index As Integer = Me.FindIndex(Function(M As SolutionMeasure) M.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
+                Dim Index As Integer = Me.IndexOf(Me.Item(MyCategory.Name))
                 Return Index
             End If
         Else

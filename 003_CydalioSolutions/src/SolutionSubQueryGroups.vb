@@ -11,7 +11,7 @@ Public Class SolutionSubQueryGroups
         If Me.CheckingExistingItem(MyCategory.Name) = False Then
             Insert(Count, MyCategory)
         Else
-            Return FindIndex(Function(tmpItem) tmpItem.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
+            Return IndexOf(Me.Item(MyCategory.Name))
         End If
         Return Count - 1
     End Function
@@ -26,7 +26,7 @@ Public Class SolutionSubQueryGroups
             If CheckingExistingItem(MyCategory.Name) = False Then
                 Insert(Count, MyCategory)
             Else
-                Return FindIndex(Function(tmpItem) tmpItem.Name.ToUpper.Equals(MyCategory.Name.ToUpper))
+                Return IndexOf(Me.Item(MyCategory.Name))
             End If
         Else
             Insert(Count, MyCategory)

@@ -24,7 +24,7 @@ Namespace OlapParser
                 Call Me.Insert(Me.Count, MyCategory)
                 Return Me.Count - 1
             Else
-                Return Me.FindIndex(Function(h) h.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
+                Return Me.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
         End Function
         Public Overridable Function CheckingExistingItem(Key As String) As Boolean

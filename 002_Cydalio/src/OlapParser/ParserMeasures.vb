@@ -10,7 +10,7 @@ Namespace OlapParser
                 MyBase.Insert(Count, MyCategory)
                 Return Count - 1
             Else
-                Return MyBase.FindIndex(Function(m) m.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
+                Return MyBase.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
         End Function
         Public Overloads Function Add(MyCategory As ParserMeasure, MyCheck As Boolean) As Integer
@@ -18,7 +18,7 @@ Namespace OlapParser
             ' is added again.
             If MyCheck = True Then
                 If CheckingExistingItem(MyCategory.UniqueName) = True Then
-                    Return FindIndex(Function(m) m.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
+                    Return IndexOf(Me.Item(MyCategory.UniqueName))
                 End If
             End If
             MyBase.Insert(Count, MyCategory)

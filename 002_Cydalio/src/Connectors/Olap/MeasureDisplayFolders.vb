@@ -77,7 +77,7 @@ Public Class MeasureDisplayFolders
     ''' </summary>
     Public Shadows Function Add(ByVal MyCategory As MeasureDisplayFolder) As Integer
         If Me.CheckingExistingItem(MyCategory.Name) = True Then
-            Return Me.FindIndex(Function(f) CStr(f.Name).ToUpper.Equals(CStr(MyCategory.Name).ToUpper))
+            Return Me.IndexOf(Me.Item(MyCategory.Name))
         End If
         Me.Insert(Me.Count, MyCategory)
         Add = Me.Count - 1
@@ -90,7 +90,7 @@ Public Class MeasureDisplayFolders
     Public Shadows Function Add(ByVal MyCategory As MeasureDisplayFolder, ByVal MyCheck As Boolean) As Integer
         If MyCheck = True Then
             If Me.CheckingExistingItem(MyCategory.Name) = True Then
-                Return Me.FindIndex(Function(f) CStr(f.Name).ToUpper.Equals(CStr(MyCategory.Name).ToUpper))
+                Return Me.IndexOf(Me.Item(MyCategory.Name))
             End If
         End If
         Me.Insert(Me.Count, MyCategory)

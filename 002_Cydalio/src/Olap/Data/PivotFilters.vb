@@ -18,7 +18,7 @@ Namespace Olap.Data
                 Me.Insert(Me.Count, MyCategory)
                 i = Me.Count - 1
             Else
-                i = MyBase.FindIndex(Function(f) f.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
+                i = MyBase.IndexOf(Me.Item(MyCategory.UniqueName))
             End If
             Return i
         End Function
@@ -36,7 +36,7 @@ Namespace Olap.Data
                     Me.Insert(Me.Count, MyCategory)
                     i = Me.Count - 1
                 Else
-                    i = MyBase.FindIndex(Function(f) f.UniqueName.ToUpper.Equals(MyCategory.UniqueName.ToUpper))
+                    i = MyBase.IndexOf(Me.Item(MyCategory.UniqueName))
                 End If
             Else
                 Me.Insert(Me.Count, MyCategory)

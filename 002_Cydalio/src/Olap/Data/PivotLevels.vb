@@ -15,7 +15,7 @@ Public Class PivotLevels
             myindex = MyBase.Count - 1
         Else
             ' Returns the index of the existing level with the same unique name, regardless of case.
-            myindex = Me.FindIndex(Function(x) x.Level.UniqueName.ToUpper.Equals(MyCategory.Level.UniqueName.ToUpper))
+            myindex = Me.IndexOf(Me.Item(MyCategory.Level.UniqueName))
         End If
         Return myindex
     End Function
@@ -30,7 +30,7 @@ Public Class PivotLevels
                 Me.Insert(MyBase.Count, MyCategory)
                 myindex = MyBase.Count - 1
             Else
-                myindex = Me.FindIndex(Function(x) x.Level.UniqueName.ToUpper.Equals(MyCategory.Level.UniqueName.ToUpper))
+                myindex = Me.IndexOf(Me.Item(MyCategory.Level.UniqueName))
             End If
         Else
             ' With MyCheck False, levels sharing a unique name are appended without any check.
