@@ -87,10 +87,7 @@ Namespace Connectors.Olap
                     mymorethan500 = myexpression.Length > 500
                     If mymorethan500 Then
                         ' A "<br/>" that the cut would split is left out whole.
-                        Dim mycut As Integer = Math.Min(500, myexpression.Length)
-                        Dim mytagstart As Integer = myexpression.IndexOf("<br/>", Math.Max(0, mycut - 4), StringComparison.Ordinal)
-                        If mytagstart >= 0 AndAlso mytagstart < mycut Then mycut = mytagstart
-                        myfilterrow = Replace(myfilterrow, "@Expression", myexpression.Substring(0, mycut) & "...")
+                        myfilterrow = Replace(myfilterrow, "@Expression", myexpression.CutBeforeTag(500) & "...")
                     Else
                         myfilterrow = Replace(myfilterrow, "@Expression", myexpression)
                     End If

@@ -37,10 +37,7 @@ Namespace Connectors.Olap
                 ' a 620-character result keeps at most its first 500 plus "...", without splitting a "<br/>".
                 isLong = expression.Length > 500
                 If isLong Then
-                    Dim cut As Integer = Math.Min(500, expression.Length)
-                    Dim tagStart As Integer = expression.IndexOf("<br/>", Math.Max(0, cut - 4), StringComparison.Ordinal)
-                    If tagStart >= 0 AndAlso tagStart < cut Then cut = tagStart
-                    row = Replace(row, "@Expression", expression.Substring(0, cut) & "...")
+                    row = Replace(row, "@Expression", expression.CutBeforeTag(500) & "...")
                 Else
                     row = Replace(row, "@Expression", expression)
                 End If

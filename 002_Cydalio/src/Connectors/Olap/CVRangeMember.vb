@@ -717,10 +717,7 @@ Namespace Connectors.Olap
                             strSimplePTDRow = Replace(strSimplePTDRow, "@PropertyName", "Expression")
                             If strSimplePTDExpr.Length > 500 Then
                                 ' A "<br/>" that the cut would split is left out whole.
-                                Dim intCut As Integer = Math.Min(500, strSimplePTDExpr.Length)
-                                Dim intTag As Integer = strSimplePTDExpr.IndexOf("<br/>", Math.Max(0, intCut - 4), StringComparison.Ordinal)
-                                If intTag >= 0 AndAlso intTag < intCut Then intCut = intTag
-                                strSimplePTDRow = Replace(strSimplePTDRow, "@PropertyValue", strSimplePTDExpr.Substring(0, intCut) & "...")
+                                strSimplePTDRow = Replace(strSimplePTDRow, "@PropertyValue", strSimplePTDExpr.CutBeforeTag(500) & "...")
                             Else
                                 strSimplePTDRow = Replace(strSimplePTDRow, "@PropertyValue", strSimplePTDExpr)
                             End If

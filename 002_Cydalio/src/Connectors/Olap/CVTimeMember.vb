@@ -1217,10 +1217,7 @@ Namespace Connectors.Olap
                             myRow = Replace(myRow, "@PropertyName", "Expression")
                             myCheck = (myExpression.Length > 500)
                             If myCheck = True Then
-                                Dim myCut As Integer = Math.Min(500, myExpression.Length)
-                                Dim myTagStart As Integer = myExpression.IndexOf("<br/>", Math.Max(0, myCut - 4), StringComparison.Ordinal)
-                                If myTagStart >= 0 AndAlso myTagStart < myCut Then myCut = myTagStart
-                                myRow = Replace(myRow, "@PropertyValue", myExpression.Substring(0, myCut) & "...")
+                                myRow = Replace(myRow, "@PropertyValue", myExpression.CutBeforeTag(500) & "...")
                             Else
                                 myRow = Replace(myRow, "@PropertyValue", myExpression)
                             End If

@@ -410,10 +410,7 @@ Partial Public Class CalculatedMember
 			' The 500-character limit counts the inserted <br/> markup as well; a <br/> that the cut
 			' would split is left out whole.
 			If MyStatement.Length > 500 Then
-				Dim MyCut As Integer = Math.Min(500, MyStatement.Length)
-				Dim MyTagStart As Integer = MyStatement.IndexOf("<br/>", Math.Max(0, MyCut - 4), StringComparison.Ordinal)
-				If MyTagStart >= 0 AndAlso MyTagStart < MyCut Then MyCut = MyTagStart
-				ttTip = Replace(ttTip, "@Expression", MyStatement.Substring(0, MyCut) & "...")
+				ttTip = Replace(ttTip, "@Expression", MyStatement.CutBeforeTag(500) & "...")
 			Else
 				ttTip = Replace(ttTip, "@Expression", MyStatement)
 			End If

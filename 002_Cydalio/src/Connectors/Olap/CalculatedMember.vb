@@ -639,10 +639,7 @@ Namespace Connectors.Olap
                     ' inserted. For example, 620 characters become at most the first 500 followed
                     ' by "...", without splitting a "<br/>".
                     If ExpressionText.Length > 500 Then
-                        Dim CutLength As Integer = System.Math.Min(500, ExpressionText.Length)
-                        Dim TagStart As Integer = ExpressionText.IndexOf("<br/>", System.Math.Max(0, CutLength - 4), StringComparison.Ordinal)
-                        If TagStart >= 0 AndAlso TagStart < CutLength Then CutLength = TagStart
-                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.Substring(0, CutLength) & "...")
+                        RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText.CutBeforeTag(500) & "...")
                     Else
                         RawStructureToReturn = Replace(RawStructureToReturn, "@Expression", ExpressionText)
                     End If

@@ -167,10 +167,7 @@ Public Class CalculatedSet
             ' At most the first 500 characters are shown, with "..." appended. The count includes
             ' the inserted "<br/>" markup, and a "<br/>" that the cut would split is left out whole.
             If s1.Length > 500 Then
-                Dim cut As Integer = Math.Min(500, s1.Length)
-                Dim tagStart As Integer = s1.IndexOf("<br/>", Math.Max(0, cut - 4), StringComparison.Ordinal)
-                If tagStart >= 0 AndAlso tagStart < cut Then cut = tagStart
-                ss = Replace(ss, "@Expression", s1.Substring(0, cut) & "...")
+                ss = Replace(ss, "@Expression", s1.CutBeforeTag(500) & "...")
             Else
                 ss = Replace(ss, "@Expression", s1)
             End If

@@ -275,10 +275,7 @@ Public Class CalculatedSet
             ' count toward it; a tag that the cut would split is left out whole.
             isLong = myExpression.Length > 500
             If isLong = True Then
-                Dim myCut As Integer = Math.Min(500, myExpression.Length)
-                Dim myTagStart As Integer = myExpression.IndexOf("<br/>", Math.Max(0, myCut - 4), StringComparison.Ordinal)
-                If myTagStart >= 0 AndAlso myTagStart < myCut Then myCut = myTagStart
-                myToolTip = Replace(myToolTip, "@Expression", myExpression.Substring(0, myCut) & "...")
+                myToolTip = Replace(myToolTip, "@Expression", myExpression.CutBeforeTag(500) & "...")
             Else
                 myToolTip = Replace(myToolTip, "@Expression", myExpression)
             End If

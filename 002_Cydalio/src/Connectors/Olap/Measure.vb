@@ -445,10 +445,7 @@ Namespace Connectors.Olap
                     mStrFields = Replace(mStrFields, "@Expression", mStrExpression)
                 Else
                     '--- Add 500 characters due to OLAP browsers may not display more than that the full expression and causing unwanted blank
-                    Dim mIntCut As Integer = Math.Min(500, mStrExpression.Length)
-                    Dim mIntTag As Integer = mStrExpression.IndexOf("<br/>", Math.Max(0, mIntCut - 4), StringComparison.Ordinal)
-                    If mIntTag >= 0 AndAlso mIntTag < mIntCut Then mIntCut = mIntTag
-                    mStrFields = Replace(mStrFields, "@Expression", mStrExpression.Substring(0, mIntCut) & "...")
+                    mStrFields = Replace(mStrFields, "@Expression", mStrExpression.CutBeforeTag(500) & "...")
                 End If
 
                 oToolTip = oToolTip & mStrFields

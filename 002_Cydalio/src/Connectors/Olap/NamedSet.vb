@@ -244,7 +244,6 @@ Public Class NamedSet
         Dim strRow As String
         Dim strToolTip As String
         Dim strExpression As String
-        Dim intCut As Integer
 
         ' The tooltip is built only once and then kept in ShortTooltip until that property is
         ' cleared.
@@ -301,9 +300,7 @@ Public Class NamedSet
                 ' The 100-character cut counts the inserted <br/> tags, ends before a tag it would
                 ' split, and is followed by an ellipsis.
                 If strExpression.Length > 100 Then
-                    intCut = strExpression.IndexOf("<br/>", 96, StringComparison.Ordinal)
-                    If intCut < 0 OrElse intCut >= 100 Then intCut = 100
-                    strRow = Replace(strRow, "@Expression", strExpression.Substring(0, intCut) & "...")
+                    strRow = Replace(strRow, "@Expression", strExpression.CutBeforeTag(100) & "...")
                 Else
                     strRow = Replace(strRow, "@Expression", strExpression)
                 End If
