@@ -36,27 +36,9 @@ Namespace Olap.Data
 
 		Friend Function Clone() As PivotLevel
 
-			Dim NewOlapLevel As PivotLevel
-
-			Dim IsAssigned As Boolean
-
 			' The Connectors level and the axis are shared with the copy. Only the Parent and
 			' Child chains are cloned, each by a recursive copy that links back to the level it came from.
-			NewOlapLevel = New PivotLevel(Me.mvarLevel, Me.mvarTableAxis)
-			NewOlapLevel.MemberCount = Me.mvarMemberCount
-			NewOlapLevel.Index = Me.mvarIndex
-
-			IsAssigned = Not Me.mvarParent Is Nothing
-			If IsAssigned Then
-				NewOlapLevel.Parent = Me.mvarParent.CloneFrom(Me, NewOlapLevel)
-			End If
-
-			IsAssigned = Not Me.mvarChild Is Nothing
-			If IsAssigned Then
-				NewOlapLevel.Child = Me.mvarChild.CloneFrom(Me, NewOlapLevel)
-			End If
-
-			Return NewOlapLevel
+			Return Me.CloneFrom(Nothing, Nothing)
 
 		End Function
 
