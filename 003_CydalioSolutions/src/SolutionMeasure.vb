@@ -59,7 +59,7 @@ Public Class SolutionMeasure
     ''' </summary>
     Protected Overrides Sub InitialiseDocument(ByVal MyItemRoot As System.Xml.XmlElement)
         Try
-            Dim currentNode As System.Xml.XmlNode
+            Dim currentNode As System.Xml.XmlElement
             Dim propertyName As String
             Dim propertyValue As String
             Dim scopeValue As String
@@ -69,8 +69,7 @@ Public Class SolutionMeasure
             If MyItemRoot.Name.Equals(GetType(SolutionMeasure).Name) = False Then Exit Sub
             If MyItemRoot.ChildNodes.Count <= 0 Then Exit Sub
             ' Children that are not elements, such as comments or text nodes, are skipped.
-            For Each currentNode In MyItemRoot.ChildNodes
-                If currentNode.NodeType <> System.Xml.XmlNodeType.Element Then Continue For
+            For Each currentNode In MyItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)()
                 propertyName = currentNode.Name
                 ' For ID, DisplayName and Expression, a missing or non-CDATA value exits the
                 ' whole method, so elements after it are never read.

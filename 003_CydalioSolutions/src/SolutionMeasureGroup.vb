@@ -64,13 +64,12 @@ Public Class SolutionMeasureGroup
             ' The root element must be named exactly SolutionMeasureGroup.
             If Not (MyItemRoot.Name.Equals(GetType(SolutionMeasureGroup).Name)) Then Exit Sub
             If MyItemRoot.ChildNodes.Count <= 0 Then Exit Sub
-            Dim MyNode As XmlNode, MySubChild As XmlNode
+            Dim MyNode As XmlElement
             Dim MySolutionMeasure As SolutionMeasure
             Dim MySubNode As XmlElement, MyKey As String
 
             ' Children that are not elements, such as comments or whitespace, are skipped.
-            For Each MyNode In MyItemRoot.ChildNodes
-                If Not TypeOf MyNode Is XmlElement Then Continue For
+            For Each MyNode In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
                 MyKey = MyNode.Name
                 If (MyKey = "ID") Then
                     If (MyNode.ChildNodes Is Nothing) Then Exit Sub
@@ -94,9 +93,7 @@ Public Class SolutionMeasureGroup
                     ' An empty measures element does not stop loading, unlike an empty ID.
                     If (MyNode.ChildNodes Is Nothing) Then Continue For
                     If MyNode.ChildNodes.Count <= 0 Then Continue For
-                    For Each MySubChild In MyNode.ChildNodes
-                        If Not TypeOf MySubChild Is XmlElement Then Continue For
-                        MySubNode = CType(MySubChild, XmlElement)
+                    For Each MySubNode In MyNode.ChildNodes.OfType(Of XmlElement)()
                         If (MySubNode.Name.Equals(GetType(SolutionMeasure).Name)) Then
                             MySolutionMeasure = New SolutionMeasure(Me, MySubNode)
                             ' Invalid measures are dropped.

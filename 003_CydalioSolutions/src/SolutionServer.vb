@@ -69,10 +69,7 @@ Public Class SolutionServer
             ElseIf MyItemRoot.ChildNodes.Count <= 0 Then
             Else
 
-                For Each MyNode As XmlNode In MyItemRoot.ChildNodes
-
-                    Dim MyItem As XmlElement = TryCast(MyNode, XmlElement)
-                    If MyItem Is Nothing Then Continue For
+                For Each MyItem As XmlElement In MyItemRoot.ChildNodes.OfType(Of XmlElement)()
 
                     Select Case MyItem.Name
                         Case "DisplayName"
@@ -95,11 +92,9 @@ Public Class SolutionServer
                             ElseIf MyItem.ChildNodes.Count <= 0 Then
                             Else
 
-                                For Each MyChildNode As XmlNode In MyItem.ChildNodes
+                                For Each MyChild As XmlElement In MyItem.ChildNodes.OfType(Of XmlElement)()
 
-                                    Dim MyChild As XmlElement = TryCast(MyChildNode, XmlElement)
-
-                                    If MyChild IsNot Nothing AndAlso MyChild.Name.Equals(GetType(SolutionDatabase).Name) Then
+                                    If MyChild.Name.Equals(GetType(SolutionDatabase).Name) Then
 
                                         Dim MyDatabase As SolutionDatabase = New SolutionDatabase(Me, MyChild)
 
