@@ -218,14 +218,18 @@ Partial Public Class CPTabControl
                 y = mvarPanelTabsRect.Bottom - GetPositioninInt(PositionIndex.BorderTop)
                 w = mvarPanelTabsRect.Width
                 h = mvarPanelTabsRect.Bottom - GetPositioninInt(PositionIndex.BorderTop)
-                e.Graphics.DrawLine(New Pen(mvarDrawBorderColor), x, y, w, h)
+                Using pLine As New Pen(mvarDrawBorderColor)
+                    e.Graphics.DrawLine(pLine, x, y, w, h)
+                End Using
                 DrawTopTabPages(e, e.Graphics)
             Else
                 x = mvarPanelTabsRect.Left
                 y = mvarPanelTabsRect.Top - GetPositioninInt(PositionIndex.BorderBottom)
                 w = mvarPanelTabsRect.Width
                 h = mvarPanelTabsRect.Top - GetPositioninInt(PositionIndex.BorderBottom)
-                e.Graphics.DrawLine(New Pen(mvarDrawBorderColor), x, y, w, h)
+                Using pLine As New Pen(mvarDrawBorderColor)
+                    e.Graphics.DrawLine(pLine, x, y, w, h)
+                End Using
                 DrawBottomTabPages(e, e.Graphics)
             End If
         End If
@@ -263,7 +267,9 @@ Partial Public Class CPTabControl
                 End Using
                 ' Unselected tabs redraw the divider at their bottom row, so it stays unbroken
                 ' under them.
-                g.DrawLine(New Pen(mvarDrawBorderColor), rectTab.Left, rectTab.Bottom - 1, rectTab.Right, rectTab.Bottom - 1)
+                Using pBorder As New Pen(mvarDrawBorderColor)
+                    g.DrawLine(pBorder, rectTab.Left, rectTab.Bottom - 1, rectTab.Right, rectTab.Bottom - 1)
+                End Using
                 If mvarDrawSeperator Then
                     Using pSeperator As New Pen(mvarTextInactiveColor)
                         g.DrawLine(pSeperator, rectTab.Right, rectTab.Top + 2, rectTab.Right, rectTab.Bottom - GetPositioninInt(PositionIndex.PagesGapBottom) - 1)
@@ -277,5 +283,7 @@ Partial Public Class CPTabControl
             DrawTabPicture(rectTab, page, g, xMax, xDraw)
             DrawTabText(rectTab, page, g, xMax, xDraw)
         Next
+        pBack.Dispose()
+        pDarkDark.Dispose()
     End Sub
 End Class
