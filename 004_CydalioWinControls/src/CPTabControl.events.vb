@@ -223,6 +223,7 @@ Partial Public Class CPTabControl
         If MyAnyTabPages Then
             ' Release references
             For Each MyTab In mvarTabPages
+                RemoveHandler MyTab.PropertyChangeEvent, AddressOf OnPagePropertyChanged
                 RemoveTabPage(MyTab)
             Next MyTab
         End If
