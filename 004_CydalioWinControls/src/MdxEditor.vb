@@ -153,12 +153,12 @@ Public Class MdxEditor
             c = " "c
 
             ' Walks backwards past spaces only, so a tab or any other character before the cursor
-            ' makes the result False. The check position > 0 means offset 0 is never read, and
-            ' reaching it counts as line start.
+            ' makes the result False. The check position >= 0 lets offset 0 be read, and going
+            ' past it counts as line start.
             For l = 1 To caretOffset
 
                 Try
-                    If (position > 0) Then
+                    If (position >= 0) Then
                         c = Me.Text.Chars(position)
                         position -= 1
                     Else
@@ -531,8 +531,8 @@ Public Class MdxEditor
         Dim MyPoint2 As Point
 
 
-        MyPoint2 = Me.GetPositionFromCharIndex(startPos)
-        MyPoint = Me.GetPositionFromCharIndex(startPos + length)
+        MyPoint2 = Me.ActiveTextAreaControl.TextArea.Document.OffsetToPosition(startPos)
+        MyPoint = Me.ActiveTextAreaControl.TextArea.Document.OffsetToPosition(startPos + length)
         Me.ActiveTextAreaControl.TextArea.SelectionManager.SetSelection(MyPoint2, MyPoint)
 
         Return Me.Document.TextBufferStrategy.GetText(startPos, length)
@@ -725,9 +725,10 @@ Public Class MdxEditor
 
             bAllowed = toolTipAllowed
 
-            ' Assigning True attaches the hover handler again even when it is already attached.
-            ' The constructor already assigns True once.
+            ' Assigning True detaches any attached hover handler before attaching it, so it is
+            ' attached only once. The constructor already assigns True once.
             If (bAllowed) Then
+                RemoveHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
                 AddHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
             Else
                 RemoveHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
