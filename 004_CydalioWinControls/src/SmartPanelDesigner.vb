@@ -168,7 +168,7 @@ Friend Class SmartPanelDesigner
 
            For Each oPanel As SmartPanel In CType(mvarOwner, SmartPanelViewer).SmartPanels
 
-               rct = oPanel.ClientRectangle
+               rct = oPanel.Bounds
 
                If (rct.Contains(point) = True) Then
                    Return True
