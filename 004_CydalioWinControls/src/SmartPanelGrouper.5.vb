@@ -211,6 +211,8 @@ Partial Public Class SmartPanelGrouper
 
         Call Me.DoSplitterMouseDown(e)
 
+        MyBase.OnMouseDown(e)
+
     End Sub
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
@@ -218,6 +220,8 @@ Partial Public Class SmartPanelGrouper
         Call Me.DoMouseUp(e)
 
         Call Me.DoSplitterMouseUp(e)
+
+        MyBase.OnMouseUp(e)
 
     End Sub
 
@@ -227,12 +231,16 @@ Partial Public Class SmartPanelGrouper
 
         ' Mouse leave also goes through the splitter resize handling, not only mouse move.
         Call Me.ReSizeSplitterControl(e)
+
+        MyBase.OnMouseLeave(e)
     End Sub
 
 
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
 
         Call Me.DoMouseMove(e)
+
+        MyBase.OnMouseMove(e)
 
         Call Me.ReSizeSplitterControl(e)
 
