@@ -143,7 +143,7 @@ Friend Class SmartPanelGrouperDesigner
 
 		Dim vp As SmartPanelViewer
 		For Each vp In CType(mvarOwner, SmartPanelGrouper).SmartPanelGroups
-			Dim rc As Rectangle = vp.ClientRectangle
+			Dim rc As Rectangle = vp.Bounds
 			If rc.Contains(point) = True Then
 				Return True
 			End If
@@ -202,7 +202,7 @@ Friend Class SmartPanelGrouperDesigner
 
 				If bCapture = True Then
 					Dim wParam As IntPtr = m.WParam
-					Dim bDown As Boolean = (wParam.ToInt32() = 1)
+					Dim bDown As Boolean = ((wParam.ToInt32() And 1) = 1)
 					If bDown = True Then
 						CType(mvarOwner, SmartPanelGrouper).DoMouseDown(New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
 					Else
