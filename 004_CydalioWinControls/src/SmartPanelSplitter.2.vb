@@ -48,7 +48,9 @@ Public Class SmartPanelSplitter
                 ' The manifest resource name must match exactly, including any root namespace,
                 ' or no icon is produced.
                 cio = ra.GetManifestResourceStream("Grip2003_H.ico")
-                ico = New Icon(cio)
+                Using cio
+                    ico = New Icon(cio)
+                End Using
             Catch ex As Exception
             End Try
 
@@ -65,7 +67,9 @@ Public Class SmartPanelSplitter
             Try
                 ra = System.Reflection.Assembly.GetExecutingAssembly
                 cio = ra.GetManifestResourceStream("Grip2003_V.ico")
-                ico = New Icon(cio)
+                Using cio
+                    ico = New Icon(cio)
+                End Using
             Catch ex As Exception
             End Try
 
@@ -126,6 +130,7 @@ Public Class SmartPanelSplitter
                 pL = New Pen(ControlPaint.LightLight(bcolor))
 
                 e.Graphics.DrawLine(pL, 0, 1, Me.Width, 1)
+                pL.Dispose()
 
             Case DockStyle.Bottom
                 pND = New Pen(ControlPaint.Dark(bcolor))
@@ -133,11 +138,14 @@ Public Class SmartPanelSplitter
 
                 e.Graphics.DrawLine(pND, 0, Me.Height - 2, Me.Width, Me.Height - 2)
                 e.Graphics.DrawLine(pN, 0, Me.Height - 1, Me.Width, Me.Height - 1)
+                pND.Dispose()
+                pN.Dispose()
 
             Case DockStyle.Left
                 pL = New Pen(ControlPaint.LightLight(bcolor))
 
                 e.Graphics.DrawLine(pL, 1, 0, 1, Me.Height)
+                pL.Dispose()
 
             Case DockStyle.Right
                 pND = New Pen(ControlPaint.Dark(bcolor))
@@ -145,6 +153,8 @@ Public Class SmartPanelSplitter
 
                 e.Graphics.DrawLine(pND, Me.Width - 2, 0, Me.Width - 2, Me.Height)
                 e.Graphics.DrawLine(pN, Me.Width - 1, 0, Me.Width - 1, Me.Height)
+                pND.Dispose()
+                pN.Dispose()
         End Select
 
         ' The grip is drawn last so it sits over the edge lines, whatever the dock value.
