@@ -27,7 +27,9 @@ Partial Public Class SmartPanelSplitter
                 ' The name must match the manifest resource name exactly. If no resource matches,
                 ' the stream is Nothing, New Icon throws, and the property returns Nothing.
                 iconStream = CurrentAssembly.GetManifestResourceStream("Grip2003_H.ico")
-                GripImage = New Icon(iconStream)
+                Using iconStream
+                    GripImage = New Icon(iconStream)
+                End Using
 
             Catch ex As System.Exception
                 Dim E As Exception = ex
@@ -49,7 +51,9 @@ Partial Public Class SmartPanelSplitter
             Try
                 CurrentAssembly = System.Reflection.Assembly.GetExecutingAssembly
                 iconStream = CurrentAssembly.GetManifestResourceStream("Grip2003_V.ico")
-                GripImage = New Icon(iconStream)
+                Using iconStream
+                    GripImage = New Icon(iconStream)
+                End Using
 
             Catch ex As System.Exception
                 Dim E As Exception = ex
@@ -72,19 +76,25 @@ Partial Public Class SmartPanelSplitter
                 Case DockStyle.Top
                     CL = New Pen(ControlPaint.LightLight(C))
                     e.Graphics.DrawLine(CL, 0, 1, .Width, 1)
+                    CL.Dispose()
                 Case DockStyle.Bottom
                     CD = New Pen(ControlPaint.Dark(C))
                     CDD = New Pen(ControlPaint.DarkDark(C))
                     e.Graphics.DrawLine(CD, 0, .Height - 2, .Width, .Height - 2)
                     e.Graphics.DrawLine(CDD, 0, .Height - 1, .Width, .Height - 1)
+                    CD.Dispose()
+                    CDD.Dispose()
                 Case DockStyle.Left
                     CLL = New Pen(ControlPaint.LightLight(C))
                     e.Graphics.DrawLine(CLL, 1, 0, 1, .Height)
+                    CLL.Dispose()
                 Case DockStyle.Right
                     CM = New Pen(ControlPaint.Dark(C))
                     CF = New Pen(ControlPaint.DarkDark(C))
                     e.Graphics.DrawLine(CM, .Width - 2, 0, .Width - 2, .Height)
                     e.Graphics.DrawLine(CF, .Width - 1, 0, .Width - 1, .Height)
+                    CM.Dispose()
+                    CF.Dispose()
             End Select
             ' The grip is drawn after the edge lines so it sits on top of them.
             PaintGripRectangle(e.Graphics)
