@@ -280,10 +280,10 @@ Partial Public Class SmartPanelViewer
 
             For Each mvarSuperPanel In mvarSmartPanels
 
-                ' ClientRectangle always starts at 0,0, so the point is tested against each
-                ' panel's size, not its position here. Each match replaces the selection, so
+                ' Bounds are in this viewer's coordinates, so the point is tested against each
+                ' panel's position and size here. Each match replaces the selection, so
                 ' the last matching panel stays selected.
-                mvarPanelRect = mvarSuperPanel.ClientRectangle
+                mvarPanelRect = mvarSuperPanel.Bounds
 
                 If mvarPanelRect.Contains(e.X, e.Y) Then
 
