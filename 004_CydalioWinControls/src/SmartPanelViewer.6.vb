@@ -39,7 +39,6 @@ Partial Public Class SmartPanelViewer
 
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
         DoMouseMove(e)
-        CType(Me, IMouseManager).DoMouseLeave(e)
     End Sub
 
     Public Sub ArrangePanels()
