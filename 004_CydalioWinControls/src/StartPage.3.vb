@@ -15,6 +15,7 @@ Partial Public Class StartPage
 	Protected Overridable Sub Recalculate()
 		Dim CurY, LevelY, MaxY As Integer
 		Dim MyWidth, LevelIndex As Integer
+		Dim WidthReset As Boolean = True
 
 		' The scroll area is cleared first, so it stays empty when there are no levels.
 		Me.AutoScrollMinSize = New Size(0, 0)
@@ -32,8 +33,8 @@ Partial Public Class StartPage
 		Me.mvarNodeHeight = CurY * 2
 		Me.mvarLevelHeight = LevelY * 2
 
-		' There is no Case Else, so any other size keeps the width, spacing and shadow values from
-		' the last call.
+		' Any other size keeps the width, spacing and shadow values from the last call, and that
+		' width is not widened by the shadow again.
 		Select Case Me.mvarSuperNodeSize
 			Case SPNodeSizeEnum.NodeSizeSmall
 				Me.mvarNodeWidth = 120
@@ -50,12 +51,14 @@ Partial Public Class StartPage
 				Me.mvarNodeHSpace = 10
 				Me.mvarNodeVSpace = 14
 				Me.mvarNodeShadowDepth = 6
+			Case Else
+				WidthReset = False
 		End Select
 
 		' The shadow widens each node and deepens each level by the shadow depth, so the layout
 		' leaves room for it.
 		If Me.mvarIncludeShadow Then
-			Me.mvarNodeWidth = Me.mvarNodeWidth + Me.mvarNodeShadowDepth
+			If WidthReset Then Me.mvarNodeWidth = Me.mvarNodeWidth + Me.mvarNodeShadowDepth
 			Me.mvarNodeHeight = Me.mvarNodeHeight + Me.mvarNodeShadowDepth
 			Me.mvarLevelHeight = Me.mvarLevelHeight + Me.mvarNodeShadowDepth
 		End If
