@@ -56,7 +56,7 @@ Partial Public Class StartPage
 
             levelBound = New Rectangle(0, drawY, mvarAbsoluteDrawRect.Width, mvarLevelHeight)
             itemRect = currentSuperLevel.SuperLevelBound
-            If itemRect.Contains(middlePoint.X, levelBound.Y) Then
+            If itemRect.Contains(e.X, levelBound.Y) Then
                 LCNodeX = levelBound.X
                 nodeY = levelBound.Y + 1
 
@@ -65,7 +65,7 @@ Partial Public Class StartPage
                     For Each sNode In currentSuperLevel.SuperNodes
                         nodeBound = New Rectangle(LCNodeX, nodeY, mvarNodeWidth, levelBound.Height - 2)
                         itemRect = sNode.SuperNodeRect
-                        If itemRect.Contains(nodeBound.X, nodeBound.Y) Then
+                        If itemRect.Contains(e.X, e.Y) Then
                             ' Only the parent's cursor is set here, and only to Hand. Nothing in
                             ' this method sets it back.
                             Parent.Cursor = Cursors.Hand
@@ -237,6 +237,7 @@ Partial Public Class StartPage
 
         MySuperNode.NodeTextRect = MyNodeBound
         bndPanel = MySuperNode.NodeTextRect
+        UIcustomerRectangle = MyNodeBound
 
         ' A zero-sized text area skips measuring and falls through to the shared drawing code
         ' below.
@@ -276,8 +277,10 @@ Partial Public Class StartPage
                         MySuperNode.NodeTextRect.Width, MySuperNode.NodeTextRect.Height)
 
                 e.Graphics.DrawString(MySuperNode.Text, drawCustomerFont, customerNameBrush, UIcustomerRectangle, textFormat)
-                ' This branch returns early, so it disposes the brush itself.
+                ' This branch returns early, so it disposes the brush, format and any created font itself.
                 customerNameBrush.Dispose()
+                textFormat.Dispose()
+                If drawCustomerFont IsNot MySuperNode.NodeFont Then drawCustomerFont.Dispose()
                 Return
             End If
         End If
@@ -290,8 +293,10 @@ Partial Public Class StartPage
         textFormat.HotkeyPrefix = HotkeyPrefix.None
         textFormat.LineAlignment = StringAlignment.Center
 
-        e.Graphics.DrawString(MySuperNode.Text, drawCustomerFont, customerNameBrush, MyNodeBound, textFormat)
+        e.Graphics.DrawString(MySuperNode.Text, drawCustomerFont, customerNameBrush, UIcustomerRectangle, textFormat)
         customerNameBrush.Dispose()
+        textFormat.Dispose()
+        If drawCustomerFont IsNot MySuperNode.NodeFont Then drawCustomerFont.Dispose()
     End Sub
 #End Region
 
