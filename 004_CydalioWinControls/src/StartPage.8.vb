@@ -42,6 +42,7 @@ Partial Public Class StartPage
             myNodeShadowRectangle = New Rectangle(MyNodeBound.X + 1, MyNodeBound.Y + 1, MyNodeBound.Width - 2, MyNodeBound.Height - 2)
             myOuterShadowRectangle = New Rectangle(MyNodeBound.X + 2, MyNodeBound.Y + 2, MyNodeBound.Width - 2, MyNodeBound.Height - 2)
 
+            myFillBrush.Dispose()
             'get the fill brush
             If GetSuperLinearGradient(MySuperNode) <> SuperLinearGradientMode.None Then
                 ' The cast assumes every SuperLinearGradientMode value other than None has the
@@ -197,6 +198,7 @@ Partial Public Class StartPage
             e.Graphics.DrawString(MySuperNode.Text, myFont, myTextBrush, myStringRectangle, myStringFormat)
             myTextBrush.Dispose()
         End If
+        myStringFormat.Dispose()
 
     End Sub
     Protected Overridable Sub DrawSuperNodeImage(ByVal MySuperNode As StartPageNode, ByVal MyNodeBound As Rectangle, ByVal e As PaintEventArgs)
@@ -247,11 +249,10 @@ Partial Public Class StartPage
     ''' </summary>
     Private Sub GetLevelRangeFromAbsoluteRectangle(ByVal MyAbsoluteRectangle As Rectangle, ByRef MyStartLevel As Integer, ByRef MyEndLevel As Integer)
 
-        If mvarSuperLevels Is Nothing Then
+        If mvarSuperLevels Is Nothing OrElse mvarSuperLevels.Count <= 0 Then
             MyStartLevel = -1
-        End If
-        If mvarSuperLevels.Count <= 0 Then
             MyEndLevel = -1
+            Exit Sub
         End If
         'get start level
         MyStartLevel = GetLevelFromDisplayY(MyAbsoluteRectangle.Y)
