@@ -91,8 +91,8 @@ Partial Public Class StartPage
 
         Dim strValue As String = ""
 
-        strValue &= "BackColor2:" & Me.BackColor2.ToString & ";"
-        strValue &= "BackColor1:" & Me.BackColor1.ToString & ";"
+        strValue &= "BackColor2:" & ColorTranslator.ToHtml(Me.BackColor2) & ";"
+        strValue &= "BackColor1:" & ColorTranslator.ToHtml(Me.BackColor1) & ";"
         strValue &= "GradientMode:" & Me.GradientMode.ToString & ";"
         strValue &= "SuperNodeSize:" & Me.SPNodeSize.ToString & ";"
 
