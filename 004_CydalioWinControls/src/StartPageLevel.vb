@@ -201,7 +201,7 @@ Public Class StartPageLevel
         Set(ByVal Value As String)
             ' Caption is raised only when the name actually changes, so assigning the same
             ' name is silent.
-            If Not mvarLevelName.Equals(Value) Then
+            If Not String.Equals(mvarLevelName, Value) Then
                 mvarLevelName = Value
                 OnPropertyChanged([Property].Caption, Value)
             End If
