@@ -302,9 +302,10 @@ Partial Public Class StartPageNode
 
             If Not bValid Then Exit Property
 
+            Dim oldVal As Object = mvarCaption
             mvarCaption = Value
 
-            Me.OnPropertyChanged([Property].Caption, Value)
+            Me.OnPropertyChanged([Property].Caption, oldVal)
         End Set
     End Property
 
@@ -317,9 +318,10 @@ Partial Public Class StartPageNode
 
             If Not bValid Then Exit Property
 
+            Dim oldVal As Object = mvarValue
             mvarValue = Value
 
-            Me.OnPropertyChanged([Property].Caption, Value)
+            Me.OnPropertyChanged([Property].Value, oldVal)
         End Set
     End Property
 
@@ -332,9 +334,10 @@ Partial Public Class StartPageNode
 
             If Not bValid Then Exit Property
 
+            Dim oldVal As Object = mvarPercentage
             mvarPercentage = Value
 
-            Me.OnPropertyChanged([Property].Caption, mvarPercentage)
+            Me.OnPropertyChanged([Property].Percentage, oldVal)
         End Set
     End Property
 
@@ -708,7 +711,7 @@ Partial Public Class StartPageNode
 	Public Function ParseString2(ByVal MyString As String) As String
         ' set default font properties
         Dim myFontFamily As String = "Tahoma"
-        Dim myFontSize As Integer = 8
+        Dim myFontSize As Single = 8
         ' Font must already be set, because its style and unit are read here as the starting
         ' values.
         Dim myFontStyle As Drawing.FontStyle = Me.Font.Style
@@ -745,10 +748,10 @@ Partial Public Class StartPageNode
                             aryFont(t) = aryFont(t).Replace("FontSize:", "")
                             aryFont(t) = aryFont(t).Replace(";", "")
                             If aryFont(t) <> "" Then
-                                ' CInt rounds the decimal size that BuildString writes. For
-                                ' example, "8.25" becomes 8 and "9.75" becomes 10. It parses with
+                                ' CSng keeps the decimal size that BuildString writes. For
+                                ' example, "8.25" stays 8.25. It parses with
                                 ' the current culture, the same culture BuildString formats with.
-                                myFontSize = CInt(aryFont(t))
+                                myFontSize = CSng(aryFont(t))
                             End If
 
                         Case aryFont(t).Contains("FontStyle:")
