@@ -94,7 +94,8 @@ Public Class StartPageNodes
 
     Public ReadOnly Property ControlPanel() As StartPage
         Get
-            Return Me.mvarSuperTree
+            If Me.mvarSuperLevel Is Nothing Then Return Me.mvarSuperTree
+            Return Me.mvarSuperLevel.StartPage
         End Get
     End Property
 
