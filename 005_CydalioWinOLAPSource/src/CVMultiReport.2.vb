@@ -469,6 +469,7 @@ ReplaceFilters:
         If MyParserObjects Is Nothing OrElse MyParserObjects.Count <= 0 Then Return
         ' Second pass: every table holding the member is updated, including the one the objects
         ' were built from.
+        Dim MyReplaceError As Exception = Nothing
         For Each reportsheet In Me.TabMain.TabPages
             If Not reportsheet.MainPanel.SmartPanelGroups Is Nothing AndAlso reportsheet.MainPanel.SmartPanelGroups.Count > 0 Then
                 Dim panelIterator As SmartPanelViewer
@@ -487,16 +488,18 @@ ReplaceFilters:
                                             MyPivot.ParserBuilder.FilterParser.ParserFilterMembers.Count > 0 Then
                                         Dim MyMember As ParserFilterMember
                                         For Each MyMember In MyPivot.ParserBuilder.FilterParser.ParserFilterMembers
-                                            ' ReplaceParserFilter runs once for each matching
-                                            ' member of a table, so a table listing the name twice
-                                            ' gets two calls.
+                                            ' ReplaceParserFilter runs once per table, at its first
+                                            ' matching member, since the call may change the
+                                            ' collection being walked.
                                             If MyMember.UniqueName.Equals(sender.UniqueName) Then
                                                 'if the unique names match then we carry on
                                                 MyPivot.ReplaceParserFilter(sender, MyParserObjects)
+                                                Exit For
                                             End If
                                         Next
                                     End If
                                 Catch ex As Exception
+                                    If MyReplaceError Is Nothing Then MyReplaceError = ex
                                 End Try
                             End If
                         Next
@@ -504,6 +507,9 @@ ReplaceFilters:
                 Next panelIterator
             End If
         Next
+        If Not MyReplaceError Is Nothing Then
+            Throw New InvalidOperationException("The report filter could not be replaced in every pivot table.", MyReplaceError)
+        End If
     End Sub
 
     ''' <summary>

@@ -592,6 +592,7 @@ Public MustInherit Class CVMultiReport
 ' Pass two also visits the table that built the set. When no table held the filter, MyData is
 ' still empty and this pass changes nothing.
 ReplaceFilters:
+        Dim MyReplaceError As Exception = Nothing
         If Not MyData Is Nothing AndAlso MyData.Count > 0 Then
             Dim MyReportSheet As CVReportSheet
             For Each MyReportSheet In Me.TabMain.TabPages
@@ -615,9 +616,11 @@ ReplaceFilters:
                                                                         For Each MyItem As ParserFilterMember In MyPivotTable.ParserBuilder.FilterParser.ParserFilterMembers
                                                                             ' Matching is by UniqueName, not by object identity,
                                                                             ' so tables holding their own copies of the filter
-                                                                            ' are updated too.
+                                                                            ' are updated too. The call runs once per table, since
+                                                                            ' it may change the collection being walked.
                                                                             If MyItem.UniqueName.Equals(MyTempData.UniqueName) Then
                                                                                 MyPivotTable.ReplaceParserFilter(MyTempData, MyData)
+                                                                                Exit For
                                                                             End If
                                                                         Next
                                                                     End If
@@ -626,7 +629,7 @@ ReplaceFilters:
                                                         End If
                                                     End If
                                                 Catch ex As Exception
-
+                                                    If MyReplaceError Is Nothing Then MyReplaceError = ex
                                                 End Try
                                             End If
                                         End If
@@ -637,6 +640,9 @@ ReplaceFilters:
                     End If
                 End If
             Next
+        End If
+        If Not MyReplaceError Is Nothing Then
+            Throw New InvalidOperationException("The report filter could not be replaced in every pivot table.", MyReplaceError)
         End If
     End Sub
 
