@@ -34,7 +34,7 @@ Partial Public MustInherit Class CVReportSheet
             Dim tsheetrefresh As IAsyncResult = Me.BeginInvoke(New CVExecuteSmartPanel(AddressOf ExecuteSmartPanel), New Object() {Me.mvarCurrentPanel})
             While Not tsheetrefresh.IsCompleted
                 Application.DoEvents()
-                tsheetrefresh.AsyncWaitHandle.WaitOne(-1, False)
+                tsheetrefresh.AsyncWaitHandle.WaitOne(0, False)
             End While
             Me.OnDocumentEvent(CVDocumentEvents.Executed, Nothing)
         End If

@@ -522,7 +522,7 @@ Partial Public MustInherit Class CVReportSheet
 
                     Do While Not mResult.IsCompleted
                         Application.DoEvents()
-                        mResult.AsyncWaitHandle.WaitOne(-1, False)
+                        mResult.AsyncWaitHandle.WaitOne(0, False)
                     Loop
 
                     Me.OnDocumentEvent(CVDocumentEvents.Executed, Nothing)
