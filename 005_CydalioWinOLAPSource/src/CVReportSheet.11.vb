@@ -53,7 +53,8 @@ Partial Public MustInherit Class CVReportSheet
                             _pivot = CType(c.Controls(0), PivotTable)
                             Dim _parser As Cydalio.OlapParser.ParserBuilder = _pivot.ParserBuilder
                             If _parser Is Nothing = False Then
-                                _ret = _parser.IsItemPresent(MyHierarchy)
+                                Dim _axis As Cydalio.Olap.Data.PivotAxisIndex = _parser.IsItemPresent(MyHierarchy)
+                                If _axis <> PivotAxisIndex.None Then _ret = _axis
                             End If
                             Select Case _ret
                                 Case PivotAxisIndex.Column
