@@ -636,10 +636,10 @@ Partial Public MustInherit Class CVReportSheet
 
                 ' A name that matches no panel leaves the graph out.
                 mmPanelPivotTable = CType(mvarOwnerDocument.GetPanel(mmPivotGraphPanelName), SmartPanel)
-                If mmPanelPivotTable IsNot Nothing Then
+                If mmPanelPivotTable IsNot Nothing AndAlso mmPanelPivotTable.Controls.Count > 0 Then
                     Select Case True
-                        ' Only the linked panel's first control is checked, so that panel must
-                        ' hold at least one control. BaseType matches only a class one step
+                        ' Only the linked panel's first control is checked, and an empty
+                        ' panel adds no graph. BaseType matches only a class one step
                         ' below PivotTable. A plain PivotTable or a deeper subclass fails this
                         ' test and nothing is drawn.
                         Case mmPanelPivotTable.Controls(0).GetType.BaseType Is GetType(PivotTable)
@@ -680,7 +680,7 @@ Partial Public MustInherit Class CVReportSheet
                 If String.IsNullOrEmpty(mmPivotGraph3DPanelName) Then Exit Sub
 
                 mmPanelPivotTable3D = CType(mvarOwnerDocument.GetPanel(mmPivotGraph3DPanelName), SmartPanel)
-                If mmPanelPivotTable3D IsNot Nothing Then
+                If mmPanelPivotTable3D IsNot Nothing AndAlso mmPanelPivotTable3D.Controls.Count > 0 Then
                     Select Case True
                         ' The same exact base-type rule as for the 2D graph: the class must
                         ' sit one level below PivotTable, not be PivotTable or a deeper
@@ -718,10 +718,10 @@ Partial Public MustInherit Class CVReportSheet
                 If String.IsNullOrEmpty(mmRRPanelName) Then Exit Sub
 
                 mmPanelRankTrendTable = CType(mvarOwnerDocument.GetPanel(mmRRPanelName), SmartPanel)
-                If mmPanelRankTrendTable IsNot Nothing Then
+                If mmPanelRankTrendTable IsNot Nothing AndAlso mmPanelRankTrendTable.Controls.Count > 0 Then
                     Select Case True
                         ' Only the first control is checked, and its direct base class must be
-                        ' exactly RankTrendTable. The linked panel must not be empty.
+                        ' exactly RankTrendTable. An empty linked panel adds no graph.
                         Case mmPanelRankTrendTable.Controls(0).GetType.BaseType Is GetType(RankTrendTable)
                             mmRankTrendTableArea = CType(mmPanelRankTrendTable.Controls(0), RankTrendTable)
                             mmNewRankQuadrantGraph = CType(mmRankTrendTableArea.CreateRankQuadrantGraph(), RankQuadrantGraph)
