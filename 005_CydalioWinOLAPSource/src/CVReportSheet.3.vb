@@ -564,14 +564,14 @@ Partial Public MustInherit Class CVReportSheet
 
                 MyPanel = CType(mvarOwnerDocument.SmartPanels(tmpPanelName), SmartPanel)
 
-                If MyPanel IsNot Nothing Then
+                If MyPanel IsNot Nothing AndAlso MyPanel.Controls.Count > 0 Then
 
                     Select Case True
 
                         ' Only a control whose immediate base type is PivotTable matches, so a
                         ' plain PivotTable or a deeper subclass in that panel is skipped
-                        ' without a chart. Index 0 on an empty Controls collection throws, so
-                        ' the named panel must already be filled before this one.
+                        ' without a chart. An empty named panel is skipped as well, so it
+                        ' must already be filled before this one.
                         Case MyPanel.Controls(0).GetType.BaseType Is GetType(PivotTable)
 
                             tmpdxp3 = CType(MyPanel.Controls(0), PivotTable)
@@ -623,7 +623,7 @@ Partial Public MustInherit Class CVReportSheet
 
                 MyPanel2 = CType(mvarOwnerDocument.SmartPanels(tmpPanelName2), SmartPanel)
 
-                If MyPanel2 IsNot Nothing Then
+                If MyPanel2 IsNot Nothing AndAlso MyPanel2.Controls.Count > 0 Then
 
                     Select Case True
 
