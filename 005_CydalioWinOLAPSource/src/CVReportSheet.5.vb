@@ -560,12 +560,9 @@ Partial Public MustInherit Class CVReportSheet
                 Dim objPanel As SmartPanel = mvarOwnerDocument.FindPanel(strPanelName)
                 If objPanel IsNot Nothing Then
                     Select Case True
-                        ' BaseType is the parent class of the hosted control's type. So this
-                        ' matches only a control whose class derives directly from PivotTable.
-                        ' A plain PivotTable or a deeper subclass falls through, and no graph
-                        ' is built. Controls(0) also assumes the found panel already holds at
-                        ' least one control.
-                        Case objPanel.Controls(0).GetType().BaseType Is GetType(PivotTable)
+                        ' Matches a hosted control that is a PivotTable or any subclass of it.
+                        ' An empty found panel falls through, and no graph is built.
+                        Case objPanel.Controls.Count > 0 AndAlso TypeOf objPanel.Controls(0) Is PivotTable
                             Dim objTable As PivotTable = CType(objPanel.Controls(0), PivotTable)
                             ' Looks up the graph's measure by name in the source table. If
                             ' none is found the method returns and no graph is added.
@@ -603,7 +600,7 @@ Partial Public MustInherit Class CVReportSheet
                 Dim objPanel As SmartPanel = mvarOwnerDocument.FindPanel(strPanelName)
                 If objPanel IsNot Nothing Then
                     Select Case True
-                        Case objPanel.Controls(0).GetType().BaseType Is GetType(PivotTable)
+                        Case objPanel.Controls.Count > 0 AndAlso TypeOf objPanel.Controls(0) Is PivotTable
                             Dim objTable As PivotTable = CType(objPanel.Controls(0), PivotTable)
                             Dim objMeasure As PivotMeasure = objTable.Measures.Item(objGraph.MeasureName)
                             If objMeasure Is Nothing Then Return
@@ -630,10 +627,10 @@ Partial Public MustInherit Class CVReportSheet
                 Dim objPanel As SmartPanel = mvarOwnerDocument.FindPanel(strPanelName)
                 If objPanel IsNot Nothing Then
                     Select Case True
-                        ' Same direct-subclass rule as the pivot graphs. The first control of
-                        ' the named panel must have RankTrendTable as its immediate base type,
-                        ' and the panel must not be empty.
-                        Case objPanel.Controls(0).GetType().BaseType Is GetType(RankTrendTable)
+                        ' Same rule as the pivot graphs. The first control of the named panel
+                        ' must be a RankTrendTable or a subclass of it, and an empty panel
+                        ' builds no graph.
+                        Case objPanel.Controls.Count > 0 AndAlso TypeOf objPanel.Controls(0) Is RankTrendTable
                             Dim objTable As RankTrendTable = CType(objPanel.Controls(0), RankTrendTable)
                             Dim objSource As RankQuadrantGraph = New RankQuadrantGraph(objTable)
                             If objSource IsNot Nothing Then
