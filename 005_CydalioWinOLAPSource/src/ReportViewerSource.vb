@@ -298,8 +298,10 @@ Public Class ReportViewerSource
                 mySolutionFile = myReportViewer.ServerUrlNode
 
                 If Not mySolutionFile Is Nothing Then
-                    ' Only the first child of each node (its text) is overwritten. The address
-                    ' and the path are each written only when their node exists.
+                    ' The first child of each node (the CDATA section the file is read from) is
+                    ' overwritten; an empty node gets one first. The address and the path are
+                    ' each written only when their node exists.
+                    If mySolutionFile.ChildNodes.Count = 0 Then mySolutionFile.AppendChild(mySolutionFile.OwnerDocument.CreateCDataSection(String.Empty))
                     mySolutionFile.ChildNodes(0).Value = Me.mvarServerUrl
 
                 End If
@@ -307,6 +309,7 @@ Public Class ReportViewerSource
                 mySolutionFile = myReportViewer.PathNode
 
                 If Not mySolutionFile Is Nothing Then
+                    If mySolutionFile.ChildNodes.Count = 0 Then mySolutionFile.AppendChild(mySolutionFile.OwnerDocument.CreateCDataSection(String.Empty))
                     mySolutionFile.ChildNodes(0).Value = Me.mvarPath
 
                 End If
@@ -316,11 +319,15 @@ Public Class ReportViewerSource
             End Try
 
             ' This is kept in its own Try so the document is still saved when writing either
-            ' node failed.
+            ' node failed. SaveDocument returns False when the file cannot be written, and the
+            ' caller is told.
             Try
-                myReportViewer.SolutionFile.SaveDocument()
+                If Not myReportViewer.SolutionFile.SaveDocument() Then
+                    Throw New System.IO.IOException("The report file could not be saved: " & myReportViewer.SolutionFile.FullName)
+                End If
 
             Catch ex As System.Exception
+                Throw
 
             End Try
 

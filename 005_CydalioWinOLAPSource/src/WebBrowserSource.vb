@@ -382,9 +382,9 @@ Public Class WebBrowserSource
             myHasSolution = myNode Is Nothing = False
 
             If myHasSolution Then
-                ' The address is written into the first child of URLNode, which must already
-                ' exist. If it does not, the error is caught here and the file is still saved
-                ' below.
+                ' The address is written into the first child of URLNode (the CDATA section the
+                ' file is read from); an empty node gets one first.
+                If myNode.ChildNodes.Count = 0 Then myNode.AppendChild(myNode.OwnerDocument.CreateCDataSection(String.Empty))
                 myNode.ChildNodes(0).Value = Me.mvarURL
             End If
 
