@@ -41,7 +41,8 @@ Partial Public Class DockMultiReport
                 Next
             Next
         Next
-        MySource.SaveDocument()
+        ' SaveDocument returns False when the file cannot be written, and the caller is told.
+        If Not MySource.SaveDocument() Then Throw New IO.IOException("The report file could not be saved: " & MySource.FullName)
         MySource.ReportSheets.Clear()
     End Sub
 
