@@ -544,12 +544,10 @@ Namespace BIAnalysis.RankStability
                         lsRankWithMdx = Cydalio.Common.Constants.CommonRoutines.OptimizeMdxCommand(lsRankWithMdx)
                     End If
                 Catch ex As Exception
-
+                    lsRankWithMdx = ""
                 End Try
 
-                ' An exception while building is swallowed, and the text built so far is returned.
-                ' If the failure happens before the forecast loop finishes, that text is the empty
-                ' string.
+                ' An exception while building is swallowed, and the result is then the empty string.
                 loResults = lsRankWithMdx
 
                 Return loResults
@@ -557,8 +555,8 @@ Namespace BIAnalysis.RankStability
         End Property
         ''' <summary>
         ''' This builds periods on axis 0 by ranked items on axis 1, with absolute rank, relative
-        ''' rank and the measure value on axis 2. The result is "" without a measure. An exception
-        ''' leaves the text as built up to that point.
+        ''' rank and the measure value on axis 2. The result is "" without a measure or when an
+        ''' exception occurs while building.
         ''' </summary>
         Public ReadOnly Property DistributionMdx() As String
             Get
@@ -789,7 +787,7 @@ Namespace BIAnalysis.RankStability
                         lsResults = Cydalio.Common.Constants.CommonRoutines.OptimizeMdxCommand(lsResults)
                     End If
                 Catch ex As Exception
-
+                    lsResults = ""
                 End Try
 
                 loResults = lsResults
@@ -832,9 +830,8 @@ Namespace BIAnalysis.RankStability
                     End If
                 End If
             Catch ex As Exception
-                ' If extraction throws, the input comes back unchanged, without the "WITH|"
-                ' prefix.
-                lsWithMdxes = MyWithMdx
+                ' If extraction throws, the input comes back as is behind the "WITH|" prefix.
+                lsWithMdxes = CType("WITH|" + MyWithMdx + "|", String)
             End Try
 
             Return lsWithMdxes
@@ -1248,7 +1245,7 @@ Namespace BIAnalysis.RankStability
 
                     lsResults = Cydalio.Common.Constants.CommonRoutines.OptimizeMdxCommand(lsResults)
                 Catch ex As Exception
-
+                    lsResults = ""
                 End Try
 
                 Return lsResults

@@ -190,7 +190,7 @@ Public Class SAData
     ''' Splits the WITH text into its calculated members and rebuilds it with one member per "|"
     ''' segment. For members A and B the result is "WITH| A| B||". Empty input gives an empty
     ''' result. If no members can be extracted, the result is also empty and no WITH clause is used.
-    ''' If extraction throws, the input text is returned unchanged.
+    ''' If extraction throws, the input text is returned as is behind the "WITH|" prefix.
     ''' </summary>
     Private Function GetWithMdx(ByVal MyWithMdx As String, ByVal MyCube As Cydalio.Connectors.Olap.Cube) As String
         Dim sWithMdx As String
@@ -217,7 +217,7 @@ Public Class SAData
                 sWithMdx = "WITH|" & sWithMdx & "|"
             End If
         Catch ex As Exception
-            sWithMdx = MyWithMdx
+            sWithMdx = "WITH|" & MyWithMdx & "|"
         End Try
 
         GetWithMdx = sWithMdx
