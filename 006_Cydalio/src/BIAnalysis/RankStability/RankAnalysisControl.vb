@@ -277,9 +277,9 @@ Public Class RankAnalysisControl
                 MinStability = System.Math.Min(MinStability, Me.MSMembers(i).StabilityRank)
                 MaxStability = System.Math.Max(MaxStability, Me.MSMembers(i).StabilityRank)
             Next
-            ' This is half the spread of StabilityRank, not its midpoint. With values 2 to 10 it
-            ' is 4, so 10 becomes 6 and 2 becomes -2 before scaling by MaxStability.
-            Dim AvgStabilityRank As Double = (MaxStability - MinStability) / 2
+            ' This is the midpoint of StabilityRank. With values 2 to 10 it
+            ' is 6, so 10 becomes 4 and 2 becomes -4 before scaling by MaxStability.
+            Dim AvgStabilityRank As Double = (MaxStability + MinStability) / 2
             Dim MinStabilityRank() As Double
             ReDim MinStabilityRank(0 To MemberCount - 1)
             For i = 0 To MemberCount - 1
@@ -313,13 +313,13 @@ Public Class RankAnalysisControl
                     MyY = MyTempY
                 Else
                     ' Screen Y grows downward, so larger StabilityRank values land lower. In the
-                    ' example above, 6 / 10 = 0.6 of the half-height below the centre.
+                    ' example above, 4 / 10 = 0.4 of the half-height below the centre.
                     MyY = MyTempY + StabilityValue / MaxStability * (MyTempY - MyMinY)
                 End If
                 ' The stored Bounds are the only hit area MouseMove uses, so tooltips follow the
                 ' last paint. The computed point is the dot's top-left corner, not its centre.
                 Dim MemberBound As New Rectangle(CInt(MyX), CInt(MyY), 5, 5)
-                e.Graphics.FillEllipse(New SolidBrush(Color.Black), MemberBound)
+                e.Graphics.FillEllipse(Brushes.Black, MemberBound)
                 Me.MSMembers(i).Bounds = MemberBound
             Next
 
@@ -336,7 +336,7 @@ Public Class RankAnalysisControl
         Bound = New Rectangle(0, 0, Me.RankAnalysisContainerControl.Width, Me.RankAnalysisContainerControl.Height)
 
         'Top Left
-        CaptionBound = New Rectangle(Bound.X + 1, Bound.Y + 1, CInt(Bound.Width / 2) - 5, 20)
+        CaptionBound = New Rectangle(Bound.X + 1, Bound.Y + 1, System.Math.Max(1, CInt(Bound.Width / 2) - 5), 20)
         ' CInt rounds half to even. A 329 px width gives 164.5, which rounds to 164, so each
         ' caption is 159 px wide and the right-hand captions start at x = 165.
         Using MyGridBrush As Brush = New LinearGradientBrush(CaptionBound, Me.HeaderColor1, Me.HeaderColor2, Drawing2D.LinearGradientMode.Vertical)
@@ -345,14 +345,14 @@ Public Class RankAnalysisControl
         Me.DrawText(e.Graphics, "Low Rank/High Stability", CaptionBound)
 
         'Top Right
-        CaptionBound = New Rectangle(Bound.X + CInt(Bound.Width / 2) + 1, Bound.Y + 1, CInt(Bound.Width / 2) - 5, 20)
+        CaptionBound = New Rectangle(Bound.X + CInt(Bound.Width / 2) + 1, Bound.Y + 1, System.Math.Max(1, CInt(Bound.Width / 2) - 5), 20)
         Using MyGridBrush As Brush = New LinearGradientBrush(CaptionBound, Me.HeaderColor1, Me.HeaderColor2, Drawing2D.LinearGradientMode.Vertical)
             e.Graphics.FillRectangle(MyGridBrush, CaptionBound)
         End Using
         Me.DrawText(e.Graphics, "High Rank/High Stability", CaptionBound)
 
         'Bottom Left
-        CaptionBound = New Rectangle(Bound.X + 1, Bound.Bottom - 20 - 1, CInt(Bound.Width / 2) - 5, 20)
+        CaptionBound = New Rectangle(Bound.X + 1, Bound.Bottom - 20 - 1, System.Math.Max(1, CInt(Bound.Width / 2) - 5), 20)
         ' The bottom captions fill the last 21 px of the container.
         Using MyGridBrush As Brush = New LinearGradientBrush(CaptionBound, Me.HeaderColor1, Me.HeaderColor2, Drawing2D.LinearGradientMode.Vertical)
             e.Graphics.FillRectangle(MyGridBrush, CaptionBound)
@@ -360,7 +360,7 @@ Public Class RankAnalysisControl
         Me.DrawText(e.Graphics, "Low Rank/Low Stability", CaptionBound)
 
         'Bottom Right
-        CaptionBound = New Rectangle(Bound.X + CInt(Bound.Width / 2) + 1, Bound.Bottom - 20 - 1, CInt(Bound.Width / 2) - 5, 20)
+        CaptionBound = New Rectangle(Bound.X + CInt(Bound.Width / 2) + 1, Bound.Bottom - 20 - 1, System.Math.Max(1, CInt(Bound.Width / 2) - 5), 20)
         Using MyGridBrush As Brush = New LinearGradientBrush(CaptionBound, Me.HeaderColor1, Me.HeaderColor2, Drawing2D.LinearGradientMode.Vertical)
             e.Graphics.FillRectangle(MyGridBrush, CaptionBound)
         End Using
@@ -411,6 +411,8 @@ Public Class RankAnalysisControl
         MyRectF = New RectangleF(MyBound.X, MyY, MyBound.Width, MyBound.Height)
         g.DrawString(MyText, MyFont, MyCaptionBrush, MyRectF, MyFormat)
         MyCaptionBrush.Dispose()
+        MyFormat.Dispose()
+        MyFont.Dispose()
     End Sub
     Protected Overridable Sub OnMeMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles RankAnalysisContainerControl.MouseDown
     End Sub
@@ -421,7 +423,7 @@ Public Class RankAnalysisControl
         Dim MyMember As IRSMember
         Dim MyListItemXML As String
         Dim myxml As String
-        If Me.C1SuperTooltip Is Nothing Then
+        If Me.C1SuperTooltip Is Nothing OrElse Not Me.ShowToolTips Then
             Exit Sub
         End If
         If Me.MSMembers.Count > 0 Then
