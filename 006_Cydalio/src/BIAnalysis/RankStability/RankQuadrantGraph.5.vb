@@ -77,6 +77,8 @@ Partial Public Class RankQuadrantGraph
             myTextRect = New RectangleF(MyBound.X, myTop, MyBound.Width, MyBound.Height)
 
             MyGraphics.DrawString(MyText, myFont, myBrush, myTextRect, myFormat)
+            myFormat.Dispose()
+            myFont.Dispose()
         End Using
 
     End Sub
