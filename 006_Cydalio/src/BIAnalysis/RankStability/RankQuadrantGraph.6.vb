@@ -45,7 +45,7 @@ Partial Public Class RankQuadrantGraph
             .Append("<RankQuadrantGraph>")
             ' A Nothing Caption makes Replace drop the placeholder, leaving an empty CDATA
             ' section.
-            .Append("<Caption><![CDATA[XXX]]></Caption>".Replace("XXX", Me.Caption))
+            .Append("<Caption><![CDATA[XXX]]></Caption>".Replace("XXX", If(Me.Caption, String.Empty).Replace("]]>", "]]]]><![CDATA[>")))
             .Append("<UniqueName><![CDATA[XXX]]></UniqueName>".Replace("XXX", Me.UniqueName))
             ' PanelID is the graph's own panel ID here, not the panel ID passed to
             ' PreparePivotGraphQuery.
