@@ -59,6 +59,8 @@ Partial Public MustInherit Class SegmentationControl
     Protected mvarSelectedNode As SegmentationNode
     Private mvarLastMousePoint As Point
     Private mvarSADescendantHierarchies As SADescendantHierarchies
+    Private mvarNodeFont As Font
+    Private mvarNodeFontIncrease As Single
 
 
 #Region "IQuery implementations"
@@ -224,24 +226,36 @@ Partial Public MustInherit Class SegmentationControl
     ''' changing the size setting or the image height.
     ''' </summary>
     Protected Overridable Sub DefineNodeSize()
-        Dim MyDrillPointFont As Font = New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
+        Dim MyBaseSize As Single = Me.Font.Size
+        If Me.Font Is mvarNodeFont Then MyBaseSize -= mvarNodeFontIncrease
+        Dim MyDrillPointFont As Font = New Font(Me.Font.FontFamily, MyBaseSize, FontStyle.Bold, GraphicsUnit.Point)
+        Dim MyDefaultFont As Font = MyDrillPointFont
+        Dim MyIncrease As Single = 0.0F
         Dim MyDistance As Integer
 
-        ' Sizes are relative to the control's current font: Small keeps its size, Medium adds 2
-        ' points and Large adds 4, all bold.
+        ' Sizes are relative to the control's font without any earlier node size increase: Small
+        ' keeps its size, Medium adds 2 points and Large adds 4, all bold.
         Select Case mvarSANodeSize
             Case SANodeSizeEnum.Small
-                MyDrillPointFont = New Font(Me.Font.FontFamily, Me.Font.Size, FontStyle.Bold, GraphicsUnit.Point)
+                MyDrillPointFont = New Font(Me.Font.FontFamily, MyBaseSize, FontStyle.Bold, GraphicsUnit.Point)
             Case SANodeSizeEnum.Medium
-                MyDrillPointFont = New Font(Me.Font.FontFamily, Me.Font.Size + 2.0F, FontStyle.Bold, GraphicsUnit.Point)
+                MyIncrease = 2.0F
+                MyDrillPointFont = New Font(Me.Font.FontFamily, MyBaseSize + MyIncrease, FontStyle.Bold, GraphicsUnit.Point)
             Case SANodeSizeEnum.Large
-                MyDrillPointFont = New Font(Me.Font.FontFamily, Me.Font.Size + 4.0F, FontStyle.Bold, GraphicsUnit.Point)
+                MyIncrease = 4.0F
+                MyDrillPointFont = New Font(Me.Font.FontFamily, MyBaseSize + MyIncrease, FontStyle.Bold, GraphicsUnit.Point)
         End Select
+        If MyDefaultFont IsNot MyDrillPointFont Then MyDefaultFont.Dispose()
 
         If Not MyDrillPointFont Is Nothing Then
-            ' Assigning Font here makes the node font the control's font, which later size reads
-            ' start from.
+            ' Assigning Font here makes the node font the control's font; later calls remove the
+            ' increase recorded here before applying the current one.
+            Dim MyReplacedFont As Font = Nothing
+            If Me.Font Is mvarNodeFont Then MyReplacedFont = mvarNodeFont
             Me.Font = MyDrillPointFont
+            If MyReplacedFont IsNot Nothing AndAlso MyReplacedFont IsNot Me.Font Then MyReplacedFont.Dispose()
+            mvarNodeFont = Me.Font
+            mvarNodeFontIncrease = MyIncrease
         Else
             MyDrillPointFont = Me.Font
         End If
