@@ -233,6 +233,7 @@ Public Class SegmentationGraphPareto
         End If
 
         Me.Chart2DControl.ChartGroups(0).ChartType = Chart2DTypeEnum.Bar
+        Me.Chart2DControl.ChartGroups(0).ChartData.SeriesList.Clear()
 
         'write data points
         For myCounter1 = 1 To mvarDataSeries
@@ -284,6 +285,7 @@ Public Class SegmentationGraphPareto
 
         Me.Chart2DControl.ChartGroups(1).ChartType = Chart2DTypeEnum.XYPlot
         Me.Chart2DControl.ChartGroups(1).Visible = True
+        Me.Chart2DControl.ChartGroups(1).ChartData.SeriesList.Clear()
 
         If Me.Chart2DControl.ChartArea.AxisY2.ValueLabels.Count > 0 Then
             Me.Chart2DControl.ChartArea.AxisY2.ValueLabels.Clear()
