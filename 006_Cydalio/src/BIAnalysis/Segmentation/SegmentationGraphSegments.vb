@@ -132,6 +132,7 @@ Namespace BIAnalysis.Segmentation
             'initialize the graph element
             Me.Chart2DControl.ChartGroups(0).ChartType = C1.Win.C1Chart.Chart2DTypeEnum.XYPlot
             'populate data for each series
+            Me.Chart2DControl.ChartGroups(0).ChartData.SeriesList.Clear()
             For IndexI = 1 To Me.mvarDataSeries
                 myGraph = Me.Chart2DControl.ChartGroups(0).ChartData.SeriesList.AddNewSeries
                 ReDim dblTempX(Me.mvarDataPoints - 1)
@@ -307,7 +308,7 @@ Namespace BIAnalysis.Segmentation
                 .AutoMin = True
                 .AutoMax = True
                 .Origin = 0
-                .Compass = C1.Win.C1Chart.CompassEnum.South
+                .Compass = C1.Win.C1Chart.CompassEnum.West
                 .Min = 0
                 ' "n" is the .NET numeric format with group separators and the culture's default
                 ' decimal places.
