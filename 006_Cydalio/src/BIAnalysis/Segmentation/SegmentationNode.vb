@@ -494,7 +494,7 @@ Namespace BIAnalysis.Segmentation
             Modified = Not (mvarValue.Equals(Value))
             If (Modified = True) Then
                 mvarValue = Value
-                OnPropertyChanged([Property].Caption, Value)
+                OnPropertyChanged([Property].Value, Value)
             End If
         End Set
     End Property
@@ -512,7 +512,7 @@ Namespace BIAnalysis.Segmentation
             Modified = Not (mvarPercentage.Equals(Value))
             If (Modified = True) Then
                 mvarPercentage = Value
-                OnPropertyChanged([Property].Caption, mvarPercentage)
+                OnPropertyChanged([Property].Percentage, mvarPercentage)
             End If
 
         End Set
@@ -821,7 +821,7 @@ Namespace BIAnalysis.Segmentation
         Dim mvarHasImage As Boolean
         Dim blnModified As Boolean
 
-        blnModified = Me.Image Is Nothing
+        blnModified = Me.Image IsNot Nothing
         If (blnModified = True) Then
             mvarHasImage = True
         Else
