@@ -85,6 +85,7 @@ Partial Public Class PivotGraph3DData
                 End If
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
