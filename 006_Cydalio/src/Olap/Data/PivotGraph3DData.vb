@@ -91,10 +91,14 @@ Partial Public Class PivotGraph3DData
 	
 	Public Property TitleY() As String
 		Get
-			If (mvarTitleY) = vbNullString Then
-				mvarTitleY = String.Empty
+			If mvarTitleYVisible = False Then
+				TitleY = String.Empty
+			Else
+				If (mvarTitleY) = vbNullString Then
+					mvarTitleY = String.Empty
+				End If
+				TitleY = mvarTitleY
 			End If
-			TitleY = mvarTitleY
 		End Get
 		Set(ByVal THEValue As String)
 			mvarTitleY = THEValue
