@@ -4,7 +4,7 @@ Public Class PivotGraphLabels
 
     ''' <summary>
     ''' Appends only when no entry has the same key (compared without case) and the same Index.
-    ''' Returns the new position; otherwise returns IndexOf for the passed label.
+    ''' Returns the new position; otherwise returns the position of the existing matching entry.
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As PivotGraphLabel) As Integer
 
@@ -14,7 +14,7 @@ Public Class PivotGraphLabels
             Insert(Count, MyCategory)
             Index = Count - 1
         Else
-            Index = IndexOf(MyCategory)
+            Index = FindIndex(Function(c) c.Key.ToUpper.Equals(MyCategory.Key.ToUpper) AndAlso c.Index = MyCategory.Index)
         End If
 
         Return Index
