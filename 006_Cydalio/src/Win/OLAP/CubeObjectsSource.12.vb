@@ -54,8 +54,10 @@ Partial Public Class CubeObjectsSource
                 Next
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
+            Me.EndUpdate()
         End Try
-        Me.EndUpdate()
     End Sub
     ''' <summary>
     ''' Replaces all nodes with the members of the hierarchy's first level. Nothing is shown when
@@ -127,6 +129,8 @@ Partial Public Class CubeObjectsSource
                                     End If
                                 Next
                             End If
+                        Else
+                            myTreechNode.Nodes.Add(New TreeNode("_node_Dummy_"))
                         End If
                         If myTreechNode.Nodes.Count > 0 Then myTreechNode.Expand()
                     ElseIf myMember.ChildCount > 0 Then
@@ -135,6 +139,7 @@ Partial Public Class CubeObjectsSource
                 Next
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         ' The first root node is always expanded once the tree is filled.
         If Me.Nodes.Count > 0 Then Me.Nodes(0).Expand()
