@@ -244,7 +244,7 @@ Namespace Win.OLAP
 
                     ' The hierarchy for a KPI is taken from the selected tree node's Tag, not from
                     ' MyData. A Nothing Tag ends with an empty menu.
-                    Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = CType(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.Hierarchy)
+                    Dim MyHierarchy As Cydalio.Connectors.Olap.Hierarchy = If(Me.SelectedNode Is Nothing, Nothing, TryCast(Me.SelectedNode.Tag, Cydalio.Connectors.Olap.Hierarchy))
                     If MyHierarchy Is Nothing Then
                         Return
                     End If
