@@ -61,7 +61,7 @@ Namespace Win.OLAP
                 'Add its levels 
                 Me.AddLevels(MyDimensionNode, True)
 
-                If Me.ShowCalculatedMembers Then
+                If Me.ShowCachedMembers Then
                     MyCachedMembersNode = New TreeNode("Cached Members", 83, 83)
                     MyDimensionNode.Nodes.Add(MyCachedMembersNode)
                 End If
@@ -280,6 +280,7 @@ Namespace Win.OLAP
                 MyDimensionNode.Tag = MyHierarchy.ParentDimension
 
                 Me.AddHierarchyGroups(MyDimensionNode)
+                Me.Nodes.Add(MyDimensionNode)
 
                 ' Expanded only when at least one group or hierarchy node was added.
                 If MyDimensionNode.Nodes.Count > 0 Then
@@ -294,12 +295,14 @@ Namespace Win.OLAP
                         MyTreeNode = New TreeNode(MyHierarchy.Name, 58, 58)
                         MyTreeNode.Tag = MyHierarchy
                         Me.AddLevels(MyTreeNode, False)
+                        Me.Nodes.Add(MyTreeNode)
                     Case DimensionDisplayDepth.MembersOnly
                         Me.AddMembers(MyHierarchy)
                     Case DimensionDisplayDepth.LevelsAndMembers
                         MyTreeNode = New TreeNode(MyHierarchy.Name, 58, 58)
                         MyTreeNode.Tag = MyHierarchy
                         Me.AddLevels(MyTreeNode, True)
+                        Me.Nodes.Add(MyTreeNode)
                 End Select
 
             End If
