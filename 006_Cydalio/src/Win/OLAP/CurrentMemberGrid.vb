@@ -280,8 +280,8 @@ Namespace Win.OLAP
         Public Sub ExecuteQuery() Implements Solutions.IQuery.ExecuteQuery
             If mvarOwner Is Nothing Then Return
             Dim tmpObject As BIAnalysis.RankStability.IRSMember = Nothing
-            ' Any exception, including a failed cast of RSMembers to List, is swallowed here. The
-            ' grid then keeps its previous contents.
+            ' Any exception, including a failed cast of RSMembers to List, is caught here. The
+            ' grid is then cleared and the error is written to the trace log.
             Try
                 ' Only the owner's base type is compared, not its own type. So only a direct
                 ' subclass of PivotTable, SegmentationControl or RankTrendTable is recognised. An
@@ -319,6 +319,8 @@ Namespace Win.OLAP
                     End If
                 End If
             Catch ex As Exception
+                GridCommon.ClearGrid(Me)
+                System.Diagnostics.Trace.TraceError(ex.ToString())
             End Try
         End Sub
         <Browsable(False)> _
