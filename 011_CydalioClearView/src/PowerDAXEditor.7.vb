@@ -34,7 +34,8 @@ Partial Public Class PowerDAXEditor
                     Me.DAXTable.SaveQuery(Me.mvarDAXQuery, True)
                 End If
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
             End Try
         End If
         ' Set before Close so the caller can read the result after the form closes.

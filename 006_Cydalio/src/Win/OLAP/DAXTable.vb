@@ -187,6 +187,14 @@ Public MustInherit Class DAXTable
         If IsDefault = True Then
             Me.Styles.Remove("DataStyle")
         End If
+        IsDefault = Me.Styles("FixedRowHeaderStyleLine") IsNot Nothing
+        If IsDefault = True Then
+            Me.Styles.Remove("FixedRowHeaderStyleLine")
+        End If
+        IsDefault = Me.Styles("FixedColumnHeaderStyleLine") IsNot Nothing
+        If IsDefault = True Then
+            Me.Styles.Remove("FixedColumnHeaderStyleLine")
+        End If
 
         LinePivotStyle = Nothing
         LineStyle = Nothing
@@ -574,6 +582,7 @@ Public MustInherit Class DAXTable
             End Select
 
         Catch ex As Exception
+            Throw
 
         End Try
 
@@ -657,6 +666,7 @@ Public MustInherit Class DAXTable
             End Select
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error")
 
         End Try
 
