@@ -496,10 +496,9 @@ exiting:
         'Para esta tabla, el panelID representa el panel al cual se refiere.
         Public ReadOnly Property SourcePanelID() As String
             Get
-                ' Unlike PivotTable, this accepts only an owner whose immediate base type is
-                ' PivotTable. An owner that is exactly a PivotTable, or of any other type, yields
-                ' String.Empty.
-                Return If(mvarOwner IsNot Nothing AndAlso (mvarOwner.GetType.BaseType Is GetType(Cydalio.Win.OLAP.PivotTable)), CType(mvarOwner, Cydalio.Win.OLAP.PivotTable).PanelID, String.Empty)
+                ' Like PivotTable, this accepts an owner that is exactly a PivotTable or a direct
+                ' subclass of it. An owner of any other type yields String.Empty.
+                Return If(Me.PivotTable IsNot Nothing, Me.PivotTable.PanelID, String.Empty)
             End Get
         End Property
 
