@@ -84,7 +84,7 @@ Namespace Win.OLAP
                         .Styles.SelectedColumnHeader.ForeColor = Color.Black
                         ' The gradient is built from the yellow back colour before BackColor is
                         ' later set to White.
-                        .Styles.SelectedColumnHeader.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(.Styles.SelectedColumnHeader, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         .Styles.SelectedColumnHeader.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         .Styles.SelectedRowHeader.MergeWith(.Styles.SelectedColumnHeader)
 
@@ -96,20 +96,20 @@ Namespace Win.OLAP
                         ' Unlike the Silver and Black cases, the Blue header lines get a
                         ' translucent colour with alpha 180.
                         MyStyle.BackColor = Color.FromArgb(180, Color.FromArgb(188, 205, 227))
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         MyStyle = .Styles("FixedColumnHeaderStyleLine")
                         If MyStyle Is Nothing Then MyStyle = .Styles.Fixed
                         MyStyle.BackColor = Color.FromArgb(180, Color.FromArgb(188, 205, 227))
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         ' Order matters. The gradient is taken from the current back colour and
                         ' only then is BackColor set to White. Swapping the two lines would give a
                         ' plain white gradient.
                         MyStyle = .Styles.SelectedColumnHeader
-                        MyStyle.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         MyStyle.BackColor = Color.White
 
@@ -129,7 +129,7 @@ Namespace Win.OLAP
                         ' satır seçildiğindeki yüzey renkleri
                         .Styles.SelectedColumnHeader.BackColor = Color.FromArgb(255, 232, 98)
                         .Styles.SelectedColumnHeader.ForeColor = Color.Black
-                        .Styles.SelectedColumnHeader.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(.Styles.SelectedColumnHeader, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         .Styles.SelectedColumnHeader.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         .Styles.SelectedRowHeader.MergeWith(.Styles.SelectedColumnHeader)
 
@@ -137,17 +137,17 @@ Namespace Win.OLAP
                         If MyStyle Is Nothing Then MyStyle = .Styles.Fixed
                         ' Opaque here, unlike the Blue case.
                         MyStyle.BackColor = Color.FromArgb(218, 223, 228)
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         MyStyle = .Styles("FixedColumnHeaderStyleLine")
                         If MyStyle Is Nothing Then MyStyle = .Styles.Fixed
                         MyStyle.BackColor = Color.FromArgb(218, 223, 228)
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         MyStyle = .Styles.SelectedColumnHeader
-                        MyStyle.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         MyStyle.BackColor = Color.White
 
@@ -164,24 +164,24 @@ Namespace Win.OLAP
                         ' satır seçildiğindeki yüzey renkleri
                         .Styles.SelectedColumnHeader.BackColor = Color.Goldenrod
                         .Styles.SelectedColumnHeader.ForeColor = Color.Black
-                        .Styles.SelectedColumnHeader.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(.Styles.SelectedColumnHeader, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         .Styles.SelectedColumnHeader.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         .Styles.SelectedRowHeader.MergeWith(.Styles.SelectedColumnHeader)
 
                         Dim MyStyle As C1.Win.C1FlexGrid.CellStyle = .Styles("FixedRowHeaderStyleLine")
                         If MyStyle Is Nothing Then MyStyle = .Styles.Fixed
                         MyStyle.BackColor = Color.FromArgb(190, 190, 190)
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         MyStyle = .Styles("FixedColumnHeaderStyleLine")
                         If MyStyle Is Nothing Then MyStyle = .Styles.Fixed
                         MyStyle.BackColor = Color.FromArgb(190, 190, 190)
-                        MyStyle.BackgroundImage = BuildStyleBackground(MyStyle.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(MyStyle.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
 
                         MyStyle = .Styles.SelectedColumnHeader
-                        MyStyle.BackgroundImage = BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor)
+                        SetStyleBackground(MyStyle, BuildStyleBackground(.Styles.SelectedColumnHeader.BackColor))
                         MyStyle.BackgroundImageLayout = C1.Win.C1FlexGrid.ImageAlignEnum.TileStretch
                         MyStyle.BackColor = Color.White
 
@@ -205,6 +205,14 @@ Namespace Win.OLAP
             End With
         End Sub
 
+
+        ' Sets the style's own background image and disposes the image it held before.
+        Private Shared Sub SetStyleBackground(ByVal MyStyle As C1.Win.C1FlexGrid.CellStyle, ByVal MyImage As System.Drawing.Image)
+            Dim OldImage As System.Drawing.Image = Nothing
+            If (MyStyle.DefinedElements And C1.Win.C1FlexGrid.StyleElementFlags.BackgroundImage) <> C1.Win.C1FlexGrid.StyleElementFlags.None Then OldImage = MyStyle.BackgroundImage
+            MyStyle.BackgroundImage = MyImage
+            If OldImage IsNot Nothing AndAlso OldImage IsNot MyImage Then OldImage.Dispose()
+        End Sub
 
         '-----------------------------------------------------------------------'
         ' ROOT NODE BACK COLOR 1 AND 2, BORDER COLOR
