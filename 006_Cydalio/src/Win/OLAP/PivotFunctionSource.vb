@@ -280,7 +280,7 @@ Public Class PivotFunctionSource
             ' Hidden before the checks below, so moving onto a group or a function without tip
             ' text clears the old tooltip.
             oSuperToolTip.Hide(Me)
-            If Not tempNode.Bounds.Contains(tempNode.TreeView.PointToScreen(tempPoint)) Then Exit Sub
+            If Not tempNode.Bounds.Contains(tempPoint) Then Exit Sub
 
             ' Get the tooltip text.
             oObject = tempNode.Tag
@@ -300,7 +300,7 @@ Public Class PivotFunctionSource
                 Dim shiftedPoint As New Point(tempPoint.X + 10, tempPoint.Y + 10)
                 ' 50000 ms keeps the tip up for 50 seconds unless the mouse moves to another node.
                 Const toolTipTimeout As Integer = 50000
-                oSuperToolTip.Show(strTip, oPivotFunctionSource, oPivotFunctionSource.PointToClient(shiftedPoint), toolTipTimeout)
+                oSuperToolTip.Show(strTip, oPivotFunctionSource, shiftedPoint, toolTipTimeout)
 
             End If
         End If
