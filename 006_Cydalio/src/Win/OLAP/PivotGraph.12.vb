@@ -39,7 +39,8 @@ Partial Public MustInherit Class PivotGraph
                 Exit Sub
             End If
 
-            ' Counts come from the bounds, so a row dimension of 0 to 3 gives 4 series.
+            ' Counts come from the bounds. PrepareDataArray starts both dimensions at 1, as the
+            ' series loops below read them, so rows 1 to 4 give 4 series.
             PivotGraphData.DataSeries = PivotGraphData.Data.GetUpperBound(0) - PivotGraphData.Data.GetLowerBound(0) + 1
             PivotGraphData.DataPoints = PivotGraphData.Data.GetUpperBound(1) - PivotGraphData.Data.GetLowerBound(1) + 1
 
@@ -143,6 +144,7 @@ Partial Public MustInherit Class PivotGraph
             ChartArea.AxisY2.Visible = True
 
         Catch e As Exception
+            System.Diagnostics.Trace.TraceError(e.ToString())
         End Try
 
     End Sub 'setGraphData
