@@ -171,7 +171,7 @@ Namespace Win.OLAP
                         End If
 
                         If MaxValue = CDbl(Me.PivotGraphData.Data.GetValue(Row, Col)) Then
-                            MaxArray(Col - 1) = MaxValue
+                            MaxArray(Col - 1) = Math.Max(0.0#, MaxValue)
                         End If
                     Next
                 Next

@@ -148,7 +148,7 @@ Namespace Win.OLAP
 						End If
 
 						If (MaximumY2Value = CDbl(Me.PivotGraphData.Data2.GetValue(SeriesIndex, PointIndex))) Then
-							MaxValueTemp2(PointIndex - 1) = MaximumY2Value
+							MaxValueTemp2(PointIndex - 1) = Math.Max(0.0R, MaximumY2Value)
 						End If
 					Next SeriesIndex
 				Next PointIndex
