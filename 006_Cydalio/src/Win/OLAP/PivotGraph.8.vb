@@ -108,7 +108,7 @@ Partial Public MustInherit Class PivotGraph
             Next
 
             ' The largest single value plus ten percent, used when series are not stacked.
-            Me.PivotGraphData.MaxY2 = MaxValue * 1.1
+            Me.PivotGraphData.MaxY2 = MaxValue + System.Math.Abs(MaxValue) * 0.1
 
             ' Below zero, the floor must cover both the lowest single value and the deepest
             ' negative stack.
