@@ -111,7 +111,7 @@ Namespace Win.OLAP
                     axisY2.Compass = CompassEnum.East
                     axisY2.IsLogarithmic = False
 
-                    If Me.PivotGraphData.MinY < 0.0R Then
+                    If Me.PivotGraphData.MinY2 < 0.0R Then
                         axisY2.Min = Me.PivotGraphData.MinY2
                         axisY2.AutoMin = False
                     Else
