@@ -502,9 +502,8 @@ Namespace Win.OLAP
         End Property
         
         ''' <summary>
-        ''' This only matches an owner whose immediate base class is PivotTable. An owner of exactly
-        ''' PivotTable type, or a deeper subclass, yields an empty string, while the PivotTable
-        ''' property also accepts the exact type.
+        ''' This matches an owner of exactly PivotTable type or an immediate subclass of it, as the
+        ''' PivotTable property does. A deeper subclass yields an empty string.
         ''' </summary>
         Public ReadOnly Property SourcePanelID() As String
             Get
@@ -513,6 +512,8 @@ Namespace Win.OLAP
                     Return String.Empty
                     
                 ElseIf Me.mvarOwner.GetType.BaseType Is GetType(PivotTable) Then
+                    Return DirectCast(Me.mvarOwner, PivotTable).PanelID
+                ElseIf Me.mvarOwner.GetType Is GetType(PivotTable) Then
                     Return DirectCast(Me.mvarOwner, PivotTable).PanelID
                 Else
                     Return String.Empty
