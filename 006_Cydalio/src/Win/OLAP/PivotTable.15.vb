@@ -94,7 +94,7 @@ Partial Public MustInherit Class PivotTable
 
 
         sc = 1
-        r = ((MyCol + 1) >= Me.Cols.Count - 1)
+        r = ((MyCol + 1) > Me.Cols.Count - 1)
 
 
         If Not r Then
