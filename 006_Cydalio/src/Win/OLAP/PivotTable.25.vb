@@ -73,9 +73,8 @@ Namespace Win.OLAP
                 Dim Node As XmlNode
                 Dim CurrentChild As XmlElement
 
-                ' When the list is empty the styles node is not touched, so whatever it already
-                ' holds stays in the XML.
-                If PivotStyleList.Count > 0 Then
+                ' The styles node is rebuilt from the current list, so an empty list clears it.
+                If PivotStyleList IsNot Nothing Then
                     Node = SerializePivotStyles(MyPivotQuery)
                     If Node IsNot Nothing Then
                         Node.RemoveAll()
