@@ -104,7 +104,7 @@ Namespace Win.OLAP
 
                 ' A missing property returns Nothing, which becomes the enum's zero value.
                 If Not MyFound Then Return Nothing
-                Return CInt(CStr(MyProperty.Value))
+                Return CType([Enum].Parse(GetType(Connectors.Olap.FiltersDisplayModeEnum), CStr(MyProperty.Value)), Connectors.Olap.FiltersDisplayModeEnum)
             End Get
             Set(value As Connectors.Olap.FiltersDisplayModeEnum)
                 ' The value is stored as text from value.ToString, not as an enum.
