@@ -132,7 +132,7 @@ Partial Public MustInherit Class PivotTable
 		Set(ByVal value As Integer)
 			' The upper bound is inclusive and matches the last-index meaning of FixedRowCount. A
 			' count of -1 leaves every row unchanged.
-			For idxR As Integer = 0 To FixedRowCount
+			For idxR As Integer = 0 To Math.Min(FixedRowCount, Rows.Count - 1)
 				Rows(idxR).HeightDisplay = value
 			Next
 			_FixedRowHeight = value
