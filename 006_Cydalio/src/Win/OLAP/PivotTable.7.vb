@@ -173,6 +173,10 @@ Partial   Public MustInherit Class PivotTable
         ' The replay runs with history switched off. Every early exit and the Catch below set it
         ' back to True.
         mvarHistoryOn = False
+        Dim OldIndex As Integer = mvarCurrentHistoryIndex
+        Dim OldDataSource As Object = mvarDataSource
+        Dim OldPivotData As Object = mvarPivotData
+        Dim OldParserBuilder As Object = mvarParserBuilder
         Try
 
             Dim MyFirstHistory As PivotHistory
@@ -186,8 +190,8 @@ Partial   Public MustInherit Class PivotTable
                 mvarHistoryOn = True
                 Exit Sub
             End If
-            ' The index moves before the query runs, so it stays moved even if ExecuteQuery throws
-            ' afterwards.
+            ' The index moves before the query runs; the Catch below sets it back if ExecuteQuery
+            ' throws afterwards.
             mvarCurrentHistoryIndex = MyFirstHistory.Index
 
             Dim IsPivot As Boolean = True
@@ -237,8 +241,12 @@ Partial   Public MustInherit Class PivotTable
 
         Catch ex As Exception
 
-            ' Any failure is swallowed here. State already assigned above, such as the index or
-            ' data source, is not rolled back.
+            ' On failure the index, data source, pivot data and builder are set back, so the
+            ' table stays on the entry it showed.
+            mvarCurrentHistoryIndex = OldIndex
+            mvarDataSource = OldDataSource
+            mvarPivotData = OldPivotData
+            mvarParserBuilder = OldParserBuilder
             mvarHistoryOn = True
         Finally
 
@@ -252,6 +260,10 @@ Partial   Public MustInherit Class PivotTable
 
 
         mvarHistoryOn = False
+        Dim OldIndex As Integer = mvarCurrentHistoryIndex
+        Dim OldDataSource As Object = mvarDataSource
+        Dim OldPivotData As Object = mvarPivotData
+        Dim OldParserBuilder As Object = mvarParserBuilder
 
 
         Try
@@ -312,6 +324,10 @@ Partial   Public MustInherit Class PivotTable
 
         Catch ex As Exception
 
+            mvarCurrentHistoryIndex = OldIndex
+            mvarDataSource = OldDataSource
+            mvarPivotData = OldPivotData
+            mvarParserBuilder = OldParserBuilder
             mvarHistoryOn = True
         End Try
     End Sub
