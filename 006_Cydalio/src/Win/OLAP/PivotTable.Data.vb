@@ -64,7 +64,7 @@ Namespace Win.OLAP
         Public ReadOnly Property PanelID() As String
             Get
                 If Me.GetType Is GetType(SmartPanel) OrElse me.Parent Is Nothing Then
-                    Return Me.TopLevelControl.Name
+                    Return If(Me.TopLevelControl, Me).Name
                 Else
                     ' Any parent that is not Nothing must be a SmartPanel, or CType throws an
                     ' InvalidCastException.
