@@ -176,8 +176,8 @@ Public Class RSCurrentMemberGraph
                 MaximumValue = Math.Max(MaximumValue, y(o))
 
                 y2(o) = MyRSMember.RSTimeMembers(n).TrendData
-                Y2Min = Math.Min(MinimumValue, y2(o))
-                Y2Max = Math.Max(MaximumValue, y2(o))
+                Y2Min = Math.Min(Y2Min, y2(o))
+                Y2Max = Math.Max(Y2Max, y2(o))
 
                 o = o + 1
                 MyAnnotations.Add(MyRSMember.RSTimeMembers(n).Caption)  '  add the x-annotation
@@ -416,8 +416,8 @@ Public Class RSCurrentMemberGraph
                 ' neighbour (2.5 gives 2, 3.5 gives 4). A value outside the Integer range throws,
                 ' and the catch ends the method.
                 y2(o) = CInt(MyRSMember.RSTimeMembers(n).RankData)
-                Y2Min = Math.Min(MinimumValue, y2(o))
-                Y2Max = Math.Max(MaximumValue, y2(o))
+                Y2Min = Math.Min(Y2Min, y2(o))
+                Y2Max = Math.Max(Y2Max, y2(o))
 
                 o = o + 1
                 MyAnnotations.Add(MyRSMember.RSTimeMembers(n).Caption)  '  add the x-annotation
