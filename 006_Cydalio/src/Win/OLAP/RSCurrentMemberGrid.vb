@@ -524,49 +524,62 @@ Public Class RSCurrentMemberGrid
             MyOlapGrid = Me
             Me.BeginUpdate()
 
-            ' These styles are built from fixed values here. Saved PivotStyles settings are not
-            ' read for the distribution table.
-            styleH = MyOlapGrid.Styles.Add("FixedRowHeaderStyle")
-            styleH.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
-            styleH.BackColor = System.Drawing.SystemColors.ControlLight
-            styleH.ForeColor = System.Drawing.SystemColors.ControlText
-            styleH.TextAlign = TextAlignEnum.CenterCenter
+            ' Existing named styles are reused. Missing ones, and the colour styles, are built from
+            ' fixed values here.
+            styleH = CType(MyOlapGrid.Styles("FixedRowHeaderStyle"), CellStyle)
+            If styleH Is Nothing Then
+                styleH = MyOlapGrid.Styles.Add("FixedRowHeaderStyle")
+                styleH.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
+                styleH.BackColor = System.Drawing.SystemColors.ControlLight
+                styleH.ForeColor = System.Drawing.SystemColors.ControlText
+                styleH.TextAlign = TextAlignEnum.CenterCenter
+            End If
 
-            styleTo = MyOlapGrid.Styles.Add("FixedColumnHeaderStyle")
-            styleTo.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
-            styleTo.BackColor = System.Drawing.SystemColors.ControlLight
-            styleTo.ForeColor = System.Drawing.SystemColors.ControlText
-            styleTo.TextAlign = TextAlignEnum.LeftCenter
+            styleTo = CType(MyOlapGrid.Styles("FixedColumnHeaderStyle"), CellStyle)
+            If styleTo Is Nothing Then
+                styleTo = MyOlapGrid.Styles.Add("FixedColumnHeaderStyle")
+                styleTo.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
+                styleTo.BackColor = System.Drawing.SystemColors.ControlLight
+                styleTo.ForeColor = System.Drawing.SystemColors.ControlText
+                styleTo.TextAlign = TextAlignEnum.LeftCenter
+            End If
 
-            style = MyOlapGrid.Styles.Add("DataStyle")
-            style.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
-            style.BackColor = System.Drawing.Color.White
-            style.ForeColor = System.Drawing.SystemColors.ControlText
-            style.TextAlign = TextAlignEnum.RightCenter
-            style.Border.Color = System.Drawing.SystemColors.Control
+            style = CType(MyOlapGrid.Styles("DataStyle"), CellStyle)
+            If style Is Nothing Then
+                style = MyOlapGrid.Styles.Add("DataStyle")
+                style.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
+                style.BackColor = System.Drawing.Color.White
+                style.ForeColor = System.Drawing.SystemColors.ControlText
+                style.TextAlign = TextAlignEnum.RightCenter
+                style.Border.Color = System.Drawing.SystemColors.Control
+            End If
 
-            styleRank = MyOlapGrid.Styles.Add("DataStyle_SKYBLUE")
+            styleRank = CType(MyOlapGrid.Styles("DataStyle_SKYBLUE"), CellStyle)
+            If styleRank Is Nothing Then styleRank = MyOlapGrid.Styles.Add("DataStyle_SKYBLUE")
             styleRank.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleRank.BackColor = System.Drawing.Color.SkyBlue
             styleRank.ForeColor = System.Drawing.SystemColors.ControlText
             styleRank.TextAlign = TextAlignEnum.RightCenter
             styleRank.Border.Color = System.Drawing.SystemColors.Control
 
-            styleDown = MyOlapGrid.Styles.Add("DataStyle_RED")
+            styleDown = CType(MyOlapGrid.Styles("DataStyle_RED"), CellStyle)
+            If styleDown Is Nothing Then styleDown = MyOlapGrid.Styles.Add("DataStyle_RED")
             styleDown.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleDown.BackColor = System.Drawing.Color.Red
             styleDown.ForeColor = System.Drawing.SystemColors.ControlText
             styleDown.TextAlign = TextAlignEnum.RightCenter
             styleDown.Border.Color = System.Drawing.SystemColors.Control
 
-            styleUp = MyOlapGrid.Styles.Add("DataStyle_GREEN")
+            styleUp = CType(MyOlapGrid.Styles("DataStyle_GREEN"), CellStyle)
+            If styleUp Is Nothing Then styleUp = MyOlapGrid.Styles.Add("DataStyle_GREEN")
             styleUp.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleUp.BackColor = System.Drawing.Color.ForestGreen
             styleUp.ForeColor = System.Drawing.SystemColors.ControlText
             styleUp.TextAlign = TextAlignEnum.RightCenter
             styleUp.Border.Color = System.Drawing.SystemColors.Control
 
-            styleP2Y = MyOlapGrid.Styles.Add("DataStyle_LemonChiffon")
+            styleP2Y = CType(MyOlapGrid.Styles("DataStyle_LemonChiffon"), CellStyle)
+            If styleP2Y Is Nothing Then styleP2Y = MyOlapGrid.Styles.Add("DataStyle_LemonChiffon")
             styleP2Y.Font = New System.Drawing.Font(CType(MyOlapGrid.Font, System.Drawing.Font), System.Drawing.FontStyle.Regular)
             styleP2Y.BackColor = System.Drawing.Color.LemonChiffon
             styleP2Y.ForeColor = System.Drawing.SystemColors.ControlText
@@ -636,6 +649,7 @@ Public Class RSCurrentMemberGrid
             Me.EndUpdate()
             MyOlapGrid = Nothing
         Catch ex As Exception
+            If MyOlapGrid IsNot Nothing Then Me.EndUpdate()
         End Try
     End Sub
     Public Property ColorSchema() As Cydalio.Common.Constants.ColorSchemaEnum Implements Cydalio.Common.IColorSchema.ColorSchema
