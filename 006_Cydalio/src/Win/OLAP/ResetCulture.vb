@@ -82,7 +82,7 @@ Namespace Win.OLAP
                     Case LanguageEnum.Malay
                         mvarCulture = CreateSpecificCulture("ms-MY")
                     Case LanguageEnum.English_Malaysian
-                        mvarCulture = CreateSpecificCulture("ms-BN")
+                        mvarCulture = CreateSpecificCulture("en-MY")
                     Case LanguageEnum.Norwegian
                         mvarCulture = CreateSpecificCulture("nb-NO")
                     Case LanguageEnum.Norwegian_Nynorsk
