@@ -54,6 +54,7 @@ Partial Public Class DialogDesignHierarchy
                             arg1 = New ListViewItem
                             arg1.Text = myNode.Text
                             arg1.ToolTipText = CType(myNode.Tag, Member).UniqueName
+                            arg1.Tag = myNode.Tag
                             ' Type is read through Object, so this call is bound at run time and
                             ' depends on the tag exposing a Type member.
                             arg1.ImageKey = CType(myNode.Tag, Object).Type
@@ -83,6 +84,7 @@ Partial Public Class DialogDesignHierarchy
                             arg1 = New ListViewItem
                             arg1.Text = myNode.Text
                             arg1.ToolTipText = CType(myNode.Tag, CalculatedMember).UniqueName
+                            arg1.Tag = myNode.Tag
                             arg1.ImageKey = CType(myNode.Tag, Object).Type
                             arg1.Checked = True
                             Me.ListView1.Items.Add(arg1)
@@ -111,6 +113,7 @@ Partial Public Class DialogDesignHierarchy
                             arg1 = New ListViewItem
                             arg1.Text = myNode.Text
                             arg1.ToolTipText = CType(myNode.Tag, Measure).UniqueName
+                            arg1.Tag = myNode.Tag
 
                             arg1.ImageKey = CType(myNode.Tag, Object).Type
                             arg1.Checked = True
@@ -142,6 +145,7 @@ Partial Public Class DialogDesignHierarchy
                             arg1 = New ListViewItem
                             arg1.Text = myNode.Text
                             arg1.ToolTipText = CType(myNode.Tag, PivotMeasure).UniqueName
+                            arg1.Tag = myNode.Tag
 
                             arg1.ImageKey = CType(myNode.Tag, Object).Type
                             arg1.Checked = True
