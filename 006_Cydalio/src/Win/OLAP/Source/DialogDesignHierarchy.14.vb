@@ -22,8 +22,8 @@ Partial Public Class DialogDesignHierarchy
     ''' </summary>
     Private Sub PrepareSelectedMemberMenus(ByRef MyMember As Member, ByRef MyMenu As System.Windows.Forms.ToolStripMenuItem)
         If MyMenu Is Nothing = False Then
-            ' Any exception stops the build silently, and the items added up to that point stay in
-            ' the menu.
+            ' Any exception stops the build and is written to the trace, and the items added up to
+            ' that point stay in the menu.
             Try
                 ' Cleared first so that calling this again for another member does not stack up
                 ' old entries.
@@ -146,6 +146,7 @@ Partial Public Class DialogDesignHierarchy
                     MyMenu.DropDownItems.Add(MyMenuItem)
                 End If
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
             End Try
         Else
             Try
@@ -270,6 +271,7 @@ Partial Public Class DialogDesignHierarchy
                     PopupMenu.Items.Add(MyMenuItem)
                 End If
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
             End Try
         End If
     End Sub
