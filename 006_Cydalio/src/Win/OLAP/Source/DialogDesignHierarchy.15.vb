@@ -146,7 +146,7 @@ Partial Public Class DialogDesignHierarchy
                             Me.PopupMenu.Items.Add(New ToolStripSeparator())
 
                             mnuChild = New ToolStripMenuItem(GetSearchMembersText() & "...", ImageList16.Images(8), AddressOf OnMenuSearchMembers)
-                            mnuChild.Tag = ParentLevel
+                            mnuChild.Tag = CType(SelectedMember.Level, Level)
                             Me.PopupMenu.Items.Add(mnuChild)
                         End If
 
@@ -242,7 +242,7 @@ Partial Public Class DialogDesignHierarchy
                             Me.PopupMenu.Items.Add(New ToolStripSeparator())
 
                             mnuSelectedMember = New ToolStripMenuItem(GetSearchMembersText() & "...", ImageList16.Images(8), AddressOf OnMenuSearchMembers)
-                            mnuSelectedMember.Tag = SelectedMemberParentLevel
+                            mnuSelectedMember.Tag = SelectedMemberLevel
                             Me.PopupMenu.Items.Add(mnuSelectedMember)
                         End If
 
