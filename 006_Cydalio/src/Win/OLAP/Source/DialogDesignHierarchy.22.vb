@@ -176,6 +176,7 @@ Private Sub PrepareTimeFunctions(ByRef MyMenu As ToolStripMenuItem, ByVal MyOwne
     Dim MenuItem As ToolStripMenuItem
 
     MenuItem = New ToolStripMenuItem("ParallelPeriod...")
+    MenuItem.Tag = MyOwner
     AddHandler MenuItem.Click, AddressOf Me.OnParallelPeriodClick
     MyMenu.DropDownItems.Add(MenuItem)
 
@@ -193,10 +194,12 @@ Private Sub PrepareTimeFunctions(ByRef MyMenu As ToolStripMenuItem, ByVal MyOwne
     MyMenu.DropDownItems.Add(MenuItem)
 
     MenuItem = New ToolStripMenuItem("ParallelPeriod...")
+    MenuItem.Tag = MyOwner
     AddHandler MenuItem.Click, AddressOf Me.OnParallelPeriodClick
     MyMenu.DropDownItems.Add(MenuItem)
 
     MenuItem = New ToolStripMenuItem("LastPeriods...")
+    MenuItem.Tag = MyOwner
     AddHandler MenuItem.Click, AddressOf Me.OnLastPeriodsClick
     MyMenu.DropDownItems.Add(MenuItem)
 
