@@ -52,7 +52,7 @@ Partial Public Class DialogDesignHierarchy
         Else
             ' Other drags must carry a string array holding one type's full name. Arrays with more
             ' than one entry are rejected, leaving the effect unchanged.
-            MyDragStrings = CType(e.Data.GetData(System.Windows.Forms.DataFormats.StringFormat), String())
+            MyDragStrings = TryCast(e.Data.GetData(System.Windows.Forms.DataFormats.StringFormat), String())
             MyDragString = ""
 
             ' This is reset on every DragOver, so it holds the type name from the latest drag
