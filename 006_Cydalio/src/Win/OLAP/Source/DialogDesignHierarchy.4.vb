@@ -50,11 +50,13 @@ Partial Class DialogDesignHierarchy
 		If MenuCommand4 Is Nothing Then
 			MenuCommand4 = New System.Windows.Forms.ToolStripMenuItem("")
 		End If
-		' These adds run on every call, not just when MenuDelete is first created.
-		MenuDelete.DropDownItems.Add(MenuRemoveSelected)
-		MenuDelete.DropDownItems.Add(New ToolStripSeparator)
-		MenuDelete.DropDownItems.Add(MenuRemoveChecked)
-		MenuDelete.DropDownItems.Add(MenuRemoveUnchecked)
+		' These adds run only while the Remove submenu is still empty.
+		If MenuDelete.DropDownItems.Count = 0 Then
+			MenuDelete.DropDownItems.Add(MenuRemoveSelected)
+			MenuDelete.DropDownItems.Add(New ToolStripSeparator)
+			MenuDelete.DropDownItems.Add(MenuRemoveChecked)
+			MenuDelete.DropDownItems.Add(MenuRemoveUnchecked)
+		End If
 		
 		' The menu is built and filled only once; later calls just reattach it.
 		If PopupMenu Is Nothing Then
