@@ -243,13 +243,17 @@ Partial Public Class DialogDesignHierarchy
     ''' Walks the top-level nodes of the selected-objects tree for the given object.
     ''' </summary>
     Private Sub AddObjectToTree(ByRef MyObject As Object)
+        AddObjectToTree(MyObject, Me.tvwSelectedObjects.Nodes)
+    End Sub
+
+    Private Sub AddObjectToTree(ByRef MyObject As Object, ByVal MyNodes As TreeNodeCollection)
         Dim MyTreeNode As TreeNode
         Dim MyEnumerator As IEnumerator
         Dim IsCalculated As Boolean
         Dim bHasDummyNode As Boolean
 
         Try
-            MyEnumerator = CType(Me.tvwSelectedObjects.Nodes.GetEnumerator(), IEnumerator)
+            MyEnumerator = CType(MyNodes.GetEnumerator(), IEnumerator)
             While MyEnumerator.MoveNext()
                 MyTreeNode = CType(MyEnumerator.Current, TreeNode)
                 If Not MyTreeNode.Tag Is Nothing Then
@@ -267,7 +271,7 @@ Partial Public Class DialogDesignHierarchy
                     ' and is not descended into.
                     bHasDummyNode = MyTreeNode.GetNodeCount(False) = 1 AndAlso MyTreeNode.Nodes(0).Name = "_node_Dummy_"
                     If Not bHasDummyNode Then
-                        AddObjectToTree(MyObject)
+                        AddObjectToTree(MyObject, MyTreeNode.Nodes)
                     End If
                 End If
             End While
