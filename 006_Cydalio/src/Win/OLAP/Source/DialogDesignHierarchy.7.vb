@@ -122,6 +122,7 @@ Partial Public Class DialogDesignHierarchy
                         End If
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             Else
                 If oMeasureGroup.Measures(False) IsNot Nothing AndAlso oMeasureGroup.Measures(False).Count > 0 Then
