@@ -280,13 +280,13 @@ Public Class DialogIsolateCells
         Dim myFirst As Boolean
 
         '----------------------------------------
-        Me.GBValue2.Visible = (Me.RBBetween.Checked OrElse Me.RBOutside.Checked)
+        myFirst = (Me.RBBetween.Checked OrElse Me.RBOutside.Checked)
+        Me.GBValue2.Visible = myFirst
         ' The second limit is shown only for the two range operators, and only then does it affect
         ' Accept.
-        Me.C1Value2.Visible = Me.GBValue2.Visible
+        Me.C1Value2.Visible = myFirst
         Me.ButtonOK.Enabled = True
         ' Check Error
-        myFirst = Me.GBValue2.Visible
         If myFirst Then
             ' Between and Outside need a strictly larger second limit. With 5 and 10 Accept is
             ' enabled; with 10 and 10, or 10 and 5, it is disabled. A limit whose text does not
