@@ -14,7 +14,7 @@ Namespace Win.OLAP.Source
       Dim myChildNode As TreeNode
       Dim myParentNode As TreeNode
 
-      ' Stays True only while the tree is being filled. The Catch below swallows every error, so
+      ' Stays True only while the tree is being filled. The Catch below reports every error, so
       ' the reset after EndUpdate always runs.
       mvarFirstPass = True
       tvRowMembers.BeginUpdate()
@@ -99,6 +99,7 @@ Namespace Win.OLAP.Source
         ' Added last, so a failure while building children leaves the tree without this hierarchy.
         tvRowMembers.Nodes.Add(mySelectedNode)
       Catch ex As Exception
+        System.Windows.Forms.MessageBox.Show(Me, ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
       End Try
 
       tvRowMembers.EndUpdate()
