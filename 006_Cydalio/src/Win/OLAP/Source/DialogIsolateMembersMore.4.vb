@@ -154,6 +154,8 @@ Partial Public Class DialogIsolateMembersMore
 
         Catch ex As Exception
 
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+
         End Try
 
         tvColumnMembers.EndUpdate()
