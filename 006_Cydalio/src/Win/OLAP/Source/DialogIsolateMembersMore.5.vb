@@ -88,6 +88,7 @@ Partial Public Class DialogIsolateMembersMore
             End If
             Me.tvFilterMembers.Nodes.Add(tnUnit)
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' This runs even when building the tree throws, because the Catch above takes every
         ' exception, so the drop-down always leaves update mode.
