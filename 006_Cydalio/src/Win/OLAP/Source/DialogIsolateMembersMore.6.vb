@@ -228,10 +228,10 @@ Partial Public Class DialogIsolateMembersMore
         ' attribute update.
         If mvarFirstPass Then Exit Sub
 
-        ' Only mouse clicks cascade. Setting Checked from code raises AfterCheck with
+        ' Only mouse clicks and key presses cascade. Setting Checked from code raises AfterCheck with
         ' TreeViewAction.Unknown, so the changes made below do not re-enter this logic and
         ' recurse.
-        If e.Action = TreeViewAction.ByMouse Then
+        If e.Action = TreeViewAction.ByMouse OrElse e.Action = TreeViewAction.ByKeyboard Then
 
             If e.Node.Nodes.Count > 0 Then
 
