@@ -93,7 +93,7 @@ Partial Public Class DialogIsolateMembersMore
 
     Private Sub TreeView1_AfterCheck(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles TreeView1.AfterCheck
         ' Programmatic changes to Checked raise AfterCheck with Unknown. The label toggle in
-        ' TreeView1_MouseClick is one of them, so it skips the child and parent cascade.
+        ' TreeView1_MouseClick is one of them, so it runs the child and parent cascade itself.
         If e.Action <> TreeViewAction.Unknown Then
             'If e.Action is Unknown that means a node is Checked or Unchecked internally by the code and not by the user.
             'This part must not be executed then, to avoid the events to be fired recursively.
@@ -117,6 +117,8 @@ Partial Public Class DialogIsolateMembersMore
         ' toggled a second time here.
         If e.X >= selBounds.Left AndAlso e.X <= selBounds.Right AndAlso e.Y >= selBounds.Top AndAlso e.Y <= selBounds.Bottom Then
             tn.Checked = Not tn.Checked
+            CheckAllChildNodes(tn, tn.Checked)
+            UnCheckParentNodes(tn)
         End If
     End Sub
 
