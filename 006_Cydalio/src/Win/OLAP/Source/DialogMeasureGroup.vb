@@ -167,6 +167,9 @@ Public Class DialogMeasureGroup
             If mvarMeasureGroup Is Nothing Then Exit Sub
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+
         End Try
 
         mvarDialogOk = True
