@@ -164,7 +164,9 @@ Public Class DialogNamedSetGroup
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "PowerPanels", _
+                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         Me.mvarDialogOk = True
