@@ -116,11 +116,11 @@ Public Class DialogParameterDefaultValue
                     MyIndex = InStr(MyIndex + 1, Me.MdxEditor.Text, MySearchText, CompareMethod.Binary)
                     If MyIndex > 0 Then
                         ' InStr is 1-based and SelectionStart 0-based, hence the +1. Every match
-                        ' starting at or before the selection start is counted, so the result is
+                        ' starting at or before the trimmed selection's start is counted, so the result is
                         ' the selection's 1-based occurrence number. For example, with the third
                         ' "a" of "a b a b a" selected, SelectionStart is 8, matches fall at 1, 5
                         ' and 9, and the count is 3.
-                        If MyIndex <= Me.MdxEditor.SelectionStart + 1 Then
+                        If MyIndex <= Me.MdxEditor.SelectionStart + Len(Me.MdxEditor.SelectedText) - Len(LTrim(Me.MdxEditor.SelectedText)) + 1 Then
                             MyPosition = MyPosition + 1
                         Else
                             Exit While
