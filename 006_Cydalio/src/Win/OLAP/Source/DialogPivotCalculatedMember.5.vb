@@ -184,7 +184,7 @@ Partial Public Class DialogPivotCalculatedMember
             End If
             ParentName = mvarHierarchy.UniqueName & ".[" & sMemberName & "]"
             ParentMember = CType(Object1.Measures.Item(ParentName), Measure)
-            IsObjectinLocalRepository = ParentMember Is Nothing
+            IsObjectinLocalRepository = Not ParentMember Is Nothing
             Exit Function
         End If
 
