@@ -42,6 +42,7 @@ Namespace Win.OLAP.Source
                     ' members below it are not found.
                     If Not (myNode.GetNodeCount(False) = 1 AndAlso myNode.Nodes(0).Text = "_node_Dummy_") Then
                         ShowCheckedNode(myNode.Nodes)
+                        If mvarShowCheckedNode Then Exit Sub
                     End If
                 End If
             Next
