@@ -273,6 +273,7 @@ Public Class DialogSelectHierarchy
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         Me.tvAvailableMembers.EndUpdate()
         ' Reset even when filling the tree failed, so later check changes always update the
