@@ -367,6 +367,8 @@ Public Class DialogSelectMeasure
                         Next
                     End If
                 Catch ex As Exception
+                    ' Passed on, so Initialize reports a failed load once.
+                    Throw
                 End Try
             Else
 
@@ -450,7 +452,7 @@ Public Class DialogSelectMeasure
         Dim myMeasureGroups As MeasureGroups
         Dim measureGroupNode As TreeNode
 
-        ' A Tag that is not a Dimension fails here; Initialize swallows the exception.
+        ' A Tag that is not a Dimension fails here; Initialize reports the exception.
         myDimension = CType(ParentNode.Tag, Dimension)
 
         If myDimension.IsMeasureDimension Then
@@ -696,6 +698,7 @@ Public Class DialogSelectMeasure
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Kept outside the Try, so painting and the check handler resume even when building fails
