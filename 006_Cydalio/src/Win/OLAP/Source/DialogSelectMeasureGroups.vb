@@ -36,6 +36,7 @@ Public Class DialogSelectMeasureGroups
         mvarLevel = MyLevel
 
         Me.ImageList16 = MyImageList
+        Me.lvSelectDataSource.SmallImageList = Me.ImageList16
         ' KeyPreview lets the form's KeyDown handler see Return, Escape and F1 before the list
         ' view consumes them.
         Me.KeyPreview = True
