@@ -37,6 +37,7 @@ Public Class DialogSelectNamedSetGroups
 
         mvarCube = MyCube
         ImageList16 = MyImageList
+        lvSelectDataSource.SmallImageList = ImageList16
         KeyPreview = True
         ' Must run after InitializeComponent, because the setter writes to MainMenu. A value
         ' outside the six handled cases leaves the designer's Office2010Silver style in place.
