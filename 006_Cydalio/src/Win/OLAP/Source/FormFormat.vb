@@ -195,7 +195,14 @@ Public Class FormFormat
                     End If
                     sDecimalString = sDecimalString & "%"
                 Case 6 ' Scientific
-                    sDecimalString = Me.txtTypes.Text
+                    sDecimalString = "0"
+                    If Me.DecimalDigits > 0 Then
+                        sDecimalString = sDecimalString & CurrentSystemNumberFormatInfo.NumberDecimalSeparator
+                        For i = 1 To Me.DecimalDigits
+                            sDecimalString = sDecimalString & "0"
+                        Next
+                    End If
+                    sDecimalString = sDecimalString & "E+00"
                 Case 7 ' Custom
                     sDecimalString = Me.txtTypes.Text
             End Select
