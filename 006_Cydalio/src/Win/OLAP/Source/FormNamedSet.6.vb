@@ -131,8 +131,10 @@ Partial Public Class FormNamedSet
         Dim bSelected As Boolean
 
         oHierarchies = Nothing
-        ' Hierarchies are offered from the cube of the currently chosen group, so a group must be
-        ' set before this button is used.
+        ' Hierarchies are offered from the cube of the currently chosen group, so a group is
+        ' asked for first when none is set.
+        If mvarNamedSetGroup Is Nothing Then ButtonSelectGroup_Click(Nothing, System.EventArgs.Empty)
+        If mvarNamedSetGroup Is Nothing Then Exit Sub
         oCube = mvarNamedSetGroup.Cube
 
         SelectHierarchyDialog = New DialogSelectHierarchy(oCube, Me.ColorSchema, True)
