@@ -96,6 +96,7 @@ Partial Public Class SparklineVB
         ' Single.MinValue and Single.MaxValue defaults are replaced by the first value.
         _maxValue = _customMax
         _minValue = _customMin
+        _points.Clear()
 
         For x = 0 To _pointsCount - 1
             ' Uses _oneValueWidth from the last CalculatePoints call. With width 100 and 8 points
@@ -112,7 +113,7 @@ Partial Public Class SparklineVB
             End If
 
             point = New PointF(xPixel, yPoint)
-            ' Appends to _points, which must already exist; earlier points are not removed here.
+            ' Appends to _points, which must already exist; earlier points are cleared before the loop.
             _points.Add(point)
             If _maxValue < point.Y Then
                 _maxValue = point.Y
@@ -174,7 +175,7 @@ Partial Public Class SparklineVB
             value = 0.0
             ' An entry that fails to parse leaves value at 0, so it still takes a slot and the
             ' point count always equals the number of entries. Parsing uses the current culture.
-            Double.TryParse(values(x).Replace(".", ","), value)
+            Double.TryParse(values(x).Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator), value)
             mvarValues.Add(value)
             ' The bounds are not reset here. On a fresh instance both start at 0, so zero always
             ' lies in the range, and an index is only recorded when a value passes the current
@@ -279,6 +280,9 @@ Partial Public Class SparklineVB
                 End If
             End Try
         End If
+
+        area.Dispose()
+        path.Dispose()
 
         ' Undo the shift before drawing the axis, since DrawZeroAxis applies its own vertical
         ' offset. The axis comes after the fill so it stays on top.
@@ -830,7 +834,7 @@ Partial Public Class SparklineVB
                             Dim brush As SolidBrush
                             brush = New SolidBrush(SparklineInfo.TrendUpColor)
                             Try
-                                graphics.FillRectangle(New SolidBrush(SparklineInfo.TrendUpColor), xPixel, 0.0F, _oneValueWidth, _chartheight / 2.0F)
+                                graphics.FillRectangle(brush, xPixel, 0.0F, _oneValueWidth, _chartheight / 2.0F)
                             Finally
                                 If Not brush Is Nothing Then
                                     brush.Dispose()
@@ -1094,7 +1098,7 @@ Partial Public Class SparklineVB
         Try
             ' The line runs at _zeroHeight across the full chart width, starting at
             ' _chartOffset.X.
-            graphics.DrawLine(New Pen(SparklineInfo.AxisColor, SparklineInfo.AxisThickness), _chartOffset.X, _zeroHeight, _chartOffset.X + _chartwidth, _zeroHeight)
+            graphics.DrawLine(pen, _chartOffset.X, _zeroHeight, _chartOffset.X + _chartwidth, _zeroHeight)
         Finally
             If Not pen Is Nothing Then
                 pen.Dispose()
