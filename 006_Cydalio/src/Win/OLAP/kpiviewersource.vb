@@ -297,6 +297,7 @@ Public Class KPIViewerSource
         Dim MyResult As KPIResult
         Dim GoalIndex As Integer
         Dim SubGroundRow As Row
+        Dim Updating As Boolean
 
         Try
             If Me.Cube Is Nothing Then Exit Sub
@@ -327,6 +328,7 @@ Public Class KPIViewerSource
             End If
 
             BeginUpdate()
+            Updating = True
 
             ' The first-pass rows only fixed the order. From here the grid holds nothing until it
             ' is rebuilt from mvarKPISetters.
@@ -432,6 +434,9 @@ Public Class KPIViewerSource
 
             Me.EndUpdate()
         Catch ex As Exception
+            If Updating Then
+                Me.EndUpdate()
+            End If
         End Try
     End Sub
 
