@@ -103,16 +103,16 @@ Partial Public Class SegementationSimulation
         oSimulation.mvarSegmentContribution_H = Me.mvarSegmentContribution_H
         oSimulation.mvarSegmentContribution_I = Me.mvarSegmentContribution_I
         oSimulation.mvarSegmentContribution_J = Me.mvarSegmentContribution_J
-        oSimulation.mvarSegmentMember_A = Me.mvarSegmentNumber_A
-        oSimulation.mvarSegmentMember_B = Me.mvarSegmentNumber_B
-        oSimulation.mvarSegmentMember_C = Me.mvarSegmentNumber_C
-        oSimulation.mvarSegmentMember_D = Me.mvarSegmentNumber_D
-        oSimulation.mvarSegmentMember_E = Me.mvarSegmentNumber_E
-        oSimulation.mvarSegmentMember_F = Me.mvarSegmentNumber_F
-        oSimulation.mvarSegmentMember_G = Me.mvarSegmentNumber_G
-        oSimulation.mvarSegmentMember_H = Me.mvarSegmentNumber_H
-        oSimulation.mvarSegmentMember_I = Me.mvarSegmentNumber_I
-        oSimulation.mvarSegmentMember_J = Me.mvarSegmentNumber_J
+        oSimulation.mvarSegmentMember_A = Me.mvarSegmentMember_A
+        oSimulation.mvarSegmentMember_B = Me.mvarSegmentMember_B
+        oSimulation.mvarSegmentMember_C = Me.mvarSegmentMember_C
+        oSimulation.mvarSegmentMember_D = Me.mvarSegmentMember_D
+        oSimulation.mvarSegmentMember_E = Me.mvarSegmentMember_E
+        oSimulation.mvarSegmentMember_F = Me.mvarSegmentMember_F
+        oSimulation.mvarSegmentMember_G = Me.mvarSegmentMember_G
+        oSimulation.mvarSegmentMember_H = Me.mvarSegmentMember_H
+        oSimulation.mvarSegmentMember_I = Me.mvarSegmentMember_I
+        oSimulation.mvarSegmentMember_J = Me.mvarSegmentMember_J
         oSimulation.mvarSimulation = Me.mvarSimulation
 
         Return (oSimulation)
