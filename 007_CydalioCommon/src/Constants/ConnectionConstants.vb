@@ -102,7 +102,7 @@ Public Class ConnectionConstants
     Public Const CS_CACHE_RATIO_2 As String = "Cache Ratio2"
     Public Const CS_CHARACTER_ENCODING As String = "Character Encoding"
     Public Const CS_COMPARE_CASE_NON_SENSITIVE_STRING_FLAGS As String = "CompareCaseNonSensitiveStringFlags"
-    Public Const CS_COMPARE_CASE_SENSITIVE_STRING_FLAGS As String = "CompareCaseensitiveStringFlags"
+    Public Const CS_COMPARE_CASE_SENSITIVE_STRING_FLAGS As String = "CompareCaseSensitiveStringFlags"
     Public Const CS_COMPRESSION_LEVEL As String = "Compression Level"
     Public Const CS_CONNECT_TO As String = "ConnectTo"
     Public Const CS_CREATECUBE As String = "CREATECUBE"
