@@ -47,7 +47,7 @@ Namespace Constants
 		Public Const TOKEN_MULTIPLY As String = "*"
 
 		Public Const PLUS_STRING As String = " + "
-		Public Const MINUS_STRING As String = " -- "
+		Public Const MINUS_STRING As String = " - "
 
 		Public Const CHARACTER_LEFT_BRACKET As String = "<"
 		Public Const CHARACTER_RIGHT_BRACKET As String = ">"
@@ -248,6 +248,7 @@ Namespace Constants
 																		"NON_EMPTY_BEHAVIOR, " & vbCrLf & _
 																		"BACK_COLOR, " & vbCrLf & _
 																		"FORE_COLOR, " & vbCrLf & _
+																		"FONT_NAME, " & vbCrLf & _
 																		"FONT_SIZE, " & vbCrLf & _
 																		"FONT_FLAGS"
 		Public Const DEFAULT_CELL_VALUE As String = ""
