@@ -33,25 +33,24 @@ Namespace Constants
 
         ''' <summary>
         ''' Maps a theme to the back colour of a selected menu item whose control lacks focus. Each
-        ''' 2007/2010 pair shares one colour, and Black uses the Black colour too. Blue, Silver and
-        ''' Black_2007 match no case, so the function ends without a Return and yields Nothing,
-        ''' which for the Color structure is Color.Empty.
+        ''' 2007/2010 pair shares one colour, and theme names without a year use the colour of the
+        ''' same family.
         ''' </summary>
         Public Shared Function Item_Selected_NoFocus_BackColor(ByVal MyColorschema As ColorSchemaEnum) As Color
             Select Case MyColorschema
-                Case ColorSchemaEnum.Black
+                Case ColorSchemaEnum.Black, ColorSchemaEnum.Black_2007
                     Return Black_Item_Selected_NoFocus_BackColor
 
                 Case ColorSchemaEnum.Black_2010
                     Return Black_Item_Selected_NoFocus_BackColor
 
-                Case ColorSchemaEnum.Blue_2007
+                Case ColorSchemaEnum.Blue, ColorSchemaEnum.Blue_2007
                     Return Blue_Item_Selected_NoFocus_BackColor
 
                 Case ColorSchemaEnum.Blue_2010
                     Return Blue_Item_Selected_NoFocus_BackColor
 
-                Case ColorSchemaEnum.Silver_2007
+                Case ColorSchemaEnum.Silver, ColorSchemaEnum.Silver_2007
                     Return Silver_Item_Selected_NoFocus_BackColor
 
                 Case ColorSchemaEnum.Silver_2010
