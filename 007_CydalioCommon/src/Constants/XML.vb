@@ -462,7 +462,7 @@ Namespace Constants
         ' When this format is used,the tags or the reverved characters xml entities lose their special meaning,you 
         ' can also include a reference to a Style Sheet in the XSL (in combination with XHTML)
         '
-        Public Const XML_TAG_CDATA_START_INCOMPLETE As String = "<![CData["
+        Public Const XML_TAG_CDATA_START_INCOMPLETE As String = "<![CDATA["
         Public Const XML_TAG_CDATA_END_INCOMPLETE As String = "]]>"
 
         ' The ReportFieldMeasure will return an XML reference to be used by the report layout file which references the measure 
