@@ -56,12 +56,21 @@ Public Module EncryptionManagement
         Dim rjndl As RijndaelManaged = New RijndaelManaged()
         Dim memoryStream As MemoryStream = New MemoryStream( _
                Convert.FromBase64String(encryptedString))
+        Dim decryptor As ICryptoTransform = rjndl.CreateDecryptor(KEY_64, IV_64)
         Dim cryptoStream As CryptoStream = New CryptoStream(memoryStream, _
-            rjndl.CreateDecryptor(KEY_64, IV_64), CryptoStreamMode.Read)
+            decryptor, CryptoStreamMode.Read)
 
         ' Create the reader that will read the decrypted data 
         Dim reader As StreamReader = New StreamReader(cryptoStream)
-        Return reader.ReadToEnd()
+        Try
+            Try
+                Return reader.ReadToEnd()
+            Finally
+                reader.Close()
+            End Try
+        Finally
+            decryptor.Dispose()
+        End Try
     End Function
 
 #Region " String Utility Functions "
