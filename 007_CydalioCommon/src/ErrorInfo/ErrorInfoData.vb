@@ -285,11 +285,11 @@ Namespace ErrorInfo
           strSeverityText = "Catastrophic"
       End Select
 
-      ' ModuleName and Description must not be Nothing, or Split throws before anything is
-      ' written. Only the description parts are used below. The module name is written whole,
+      ' A ModuleName or Description of Nothing is split as an empty string. Only the
+      ' description parts are used below. The module name is written whole,
       ' pipes included.
-      astrModuleNameParts = Me.ModuleName.Split(CChar(MESSAGE_PART_DELIMITER))
-      astrDescriptionParts = Me.Description.Split(CChar(MESSAGE_PART_DELIMITER))
+      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
+      astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append("Workstation name: " & Me.WorkstationName & vbCrLf)
       sb.Append("Application name: " & Me.ApplicationName & vbCrLf)
@@ -375,8 +375,8 @@ Namespace ErrorInfo
           strSeverityText = "Catastrophic"
       End Select
 
-      astrModuleNameParts = Me.ModuleName.Split(CChar(MESSAGE_PART_DELIMITER))
-      astrDescriptionParts = Me.Description.Split(CChar(MESSAGE_PART_DELIMITER))
+      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
+      astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append(vbTab & "<Workstation>" & vbCrLf & vbTab & vbTab & _
                 Me.WorkstationName & _
@@ -413,11 +413,11 @@ Namespace ErrorInfo
                 vbCrLf & vbTab & "</Number>" & vbCrLf)
 
       sb.Append(vbTab & "<Description>" & vbCrLf & vbTab & vbTab & _
-                Me.Description & _
+                System.Security.SecurityElement.Escape(Me.Description) & _
                 vbCrLf & vbTab & "</Description>" & vbCrLf)
 
       sb.Append(vbTab & "<Source>" & vbCrLf & vbTab & vbTab & _
-                Me.Source & _
+                System.Security.SecurityElement.Escape(Me.Source) & _
                 vbCrLf & vbTab & "</Source>" & vbCrLf)
 
       sb.Append(vbTab & "<ModuleName>" & vbCrLf & vbTab & vbTab & _
@@ -437,7 +437,7 @@ Namespace ErrorInfo
                 vbCrLf & vbTab & "</HelpContext>" & vbCrLf)
 
       sb.Append(vbTab & "<StackTrace>" & vbCrLf & vbTab & vbTab & _
-                Me.StackTrace & _
+                System.Security.SecurityElement.Escape(Me.StackTrace) & _
                 vbCrLf & vbTab & "</StackTrace>" & vbCrLf)
 
       Return sb.ToString
@@ -484,8 +484,8 @@ Namespace ErrorInfo
           strSeverityText = "Catastrophic"
       End Select
 
-      astrModuleNameParts = Me.ModuleName.Split(CChar(MESSAGE_PART_DELIMITER))
-      astrDescriptionParts = Me.Description.Split(CChar(MESSAGE_PART_DELIMITER))
+      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
+      astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append("<TR>" & vbCrLf)
       sb.Append("<TD>" & vbCrLf)
@@ -556,7 +556,7 @@ Namespace ErrorInfo
       sb.Append("</TD>" & vbCrLf)
       sb.Append("<TD>" & vbCrLf)
       ' Shown unsplit, so "|" separators appear literally, unlike in the text form.
-      sb.Append(Me.Description & vbCrLf)
+      sb.Append(System.Security.SecurityElement.Escape(Me.Description) & vbCrLf)
       sb.Append("</TD>" & vbCrLf)
       sb.Append("</TR>" & vbCrLf)
 
@@ -565,7 +565,7 @@ Namespace ErrorInfo
       sb.Append("<STRONG>" & "Source" & "</STRONG>" & vbCrLf)
       sb.Append("</TD>" & vbCrLf)
       sb.Append("<TD>" & vbCrLf)
-      sb.Append(Me.Source & vbCrLf)
+      sb.Append(System.Security.SecurityElement.Escape(Me.Source) & vbCrLf)
       sb.Append("</TD>" & vbCrLf)
       sb.Append("</TR>" & vbCrLf)
 
@@ -612,7 +612,7 @@ Namespace ErrorInfo
       sb.Append("<TD>" & vbCrLf)
       ' Line breaks in the stack trace are passed through as they stand, and HTML displays them as
       ' spaces unless the page styles this cell otherwise.
-      sb.Append(Me.StackTrace & vbCrLf)
+      sb.Append(System.Security.SecurityElement.Escape(Me.StackTrace) & vbCrLf)
       sb.Append("</TD>" & vbCrLf)
       sb.Append("</TR>" & vbCrLf)
 
