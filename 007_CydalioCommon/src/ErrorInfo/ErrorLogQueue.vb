@@ -291,16 +291,19 @@ Namespace ErrorInfo
 
             ' add the error to the logging queue
             Monitor.Enter(Me)
-            mvarErrorQueue.Enqueue(lvarError)
+            Try
+                mvarErrorQueue.Enqueue(lvarError)
 
-            ' raise the event that the queue has changed
-            RaiseEvent QueueChanged()
+                ' raise the event that the queue has changed
+                RaiseEvent QueueChanged()
 
-            ' let the log writer take care of the queue
-            mvarLogWriter.RunThread()
+                ' let the log writer take care of the queue
+                mvarLogWriter.RunThread()
 
-            Monitor.Pulse(Me)
-            Monitor.Exit(Me)
+            Finally
+                Monitor.Pulse(Me)
+                Monitor.Exit(Me)
+            End Try
         End Sub
 #End Region
 
@@ -310,38 +313,47 @@ Namespace ErrorInfo
             ' this is only called when the interval has passed or is a forced write
             ' (when last error written, queue is full)
 
-            Select Case mvarLogTarget
-                Case ErrorLogTargetEnum.XmlFile
-                    ' a) print the entries to a file on disk (if it is a file)
-                    If WriteQueueToFile() Then
-                        RaiseEvent LogChanged()
-                        ' LogChanged is raised before the reset, so its handlers still see the
-                        ' entries just written through ErrorQueue. A failed write keeps the queue,
-                        ' so those entries go out again on the next call.
-                        Call ResetQueue()
-                    End If
+            If Not Monitor.TryEnter(Me, 500) Then
+                Exit Sub
+            End If
 
-                Case ErrorLogTargetEnum.WindowsLog
-                    ' b) write entries to Windows NT Event Log
-                    If WriteQueueToWindowsLog() Then
-                        RaiseEvent LogChanged()
-                        Call ResetQueue()
-                    End If
+            Try
+                Select Case mvarLogTarget
+                    Case ErrorLogTargetEnum.XmlFile
+                        ' a) print the entries to a file on disk (if it is a file)
+                        If WriteQueueToFile() Then
+                            RaiseEvent LogChanged()
+                            ' LogChanged is raised before the reset, so its handlers still see the
+                            ' entries just written through ErrorQueue. A failed write keeps the queue,
+                            ' so those entries go out again on the next call.
+                            Call ResetQueue()
+                        End If
 
-                Case ErrorLogTargetEnum.Database
-                    ' c) write entries to SQL Server
-                    If WriteQueueToDatabase() Then
-                        RaiseEvent LogChanged()
-                        Call ResetQueue()
-                    End If
+                    Case ErrorLogTargetEnum.WindowsLog
+                        ' b) write entries to Windows NT Event Log
+                        If WriteQueueToWindowsLog() Then
+                            RaiseEvent LogChanged()
+                            Call ResetQueue()
+                        End If
 
-                Case ErrorLogTargetEnum.Application
-                    ' d) the data is made available to the outside application
-                    If WriteQueueToApplication() Then
-                        RaiseEvent LogChanged()
-                        Call ResetQueue()
-                    End If
-            End Select
+                    Case ErrorLogTargetEnum.Database
+                        ' c) write entries to SQL Server
+                        If WriteQueueToDatabase() Then
+                            RaiseEvent LogChanged()
+                            Call ResetQueue()
+                        End If
+
+                    Case ErrorLogTargetEnum.Application
+                        ' d) the data is made available to the outside application
+                        If WriteQueueToApplication() Then
+                            RaiseEvent LogChanged()
+                            Call ResetQueue()
+                        End If
+                End Select
+
+            Finally
+                Monitor.Exit(Me)
+            End Try
         End Sub
 #End Region
 
@@ -371,12 +383,15 @@ Namespace ErrorInfo
                     If lvarFileData <> "" Then
                         ' open our generic access log which handles all classes, namespaces
                         lvarOutFile = System.IO.File.AppendText(mvarLogFilename)
-                        ' write the file data
-                        lvarOutFile.Write(lvarFileData)
+                        Try
+                            ' write the file data
+                            lvarOutFile.Write(lvarFileData)
 
-                        ' close the file object since we are done with it
-                        lvarOutFile.Flush()
-                        lvarOutFile.Close()
+                            ' close the file object since we are done with it
+                            lvarOutFile.Flush()
+                        Finally
+                            lvarOutFile.Close()
+                        End Try
                     End If
 
                     ' OK done
@@ -451,15 +466,19 @@ Namespace ErrorInfo
                         ' lvarEventSource holds the machine name and goes into the machine-name
                         ' argument. The log name is passed as both the log and the source.
                         lvarEventLog = New EventLog(mvarLogName, lvarEventSource, mvarLogName)
-
-                        ' 1 = generic information text
-                        lvarEventLog.WriteEntry(lvarEventText, lvarEventType, 1)
+                        Try
+                            ' 1 = generic information text
+                            lvarEventLog.WriteEntry(lvarEventText, lvarEventType, 1)
+                        Finally
+                            lvarEventLog.Dispose()
+                        End Try
 
                         ' OK done
                         lvarRetVal = True
                     Next
 
                 Catch ex As Exception
+                    lvarRetVal = False
                     lvarError = New ApplicationError(ErrorTypeEnum.Exception, ErrorSeverityEnum.High, ex, MyBase.GetType().Name)
                 End Try
 
@@ -606,14 +625,23 @@ Namespace ErrorInfo
         Private Sub WriteQueueToApplicationHandler()
             Dim lvarOk As Boolean
 
-            ' write everything to the target app
-            lvarOk = WriteQueueToApplication()
-
-            If lvarOk Then
-                ' Unlike WriteQueuedMessages, this path resets the queue without raising
-                ' LogChanged.
-                Call ResetQueue()
+            If Not Monitor.TryEnter(Me, 500) Then
+                Exit Sub
             End If
+
+            Try
+                ' write everything to the target app
+                lvarOk = WriteQueueToApplication()
+
+                If lvarOk Then
+                    ' Unlike WriteQueuedMessages, this path resets the queue without raising
+                    ' LogChanged.
+                    Call ResetQueue()
+                End If
+
+            Finally
+                Monitor.Exit(Me)
+            End Try
         End Sub
 #End Region
 
