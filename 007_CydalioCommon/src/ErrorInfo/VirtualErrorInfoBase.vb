@@ -158,6 +158,9 @@ Namespace ErrorInfo
             ' If this is an Exception, take over its details
             If [Exception] IsNot Nothing Then
 
+                ' Load the given exception into Err so its values describe this exception
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError([Exception])
+
                 ' Error number
                 mvarNumber = Err.Number
 
@@ -176,8 +179,8 @@ Namespace ErrorInfo
 
                 ' Error source, help file and context
                 mvarSource = [Exception].Source
-                ' The help file and context also come from Err and not from the exception, so the
-                ' same Catch-block rule applies.
+                ' The help file and context also come from Err, which now holds the given
+                ' exception.
                 mvarHelpFile = Err.HelpFile
                 mvarHelpContext = Err.HelpContext
             End If
@@ -209,6 +212,9 @@ Namespace ErrorInfo
 
             ' If this is an Exception, take over its details
             If [Exception] IsNot Nothing Then
+
+                ' Load the given exception into Err so its values describe this exception
+                Microsoft.VisualBasic.CompilerServices.ProjectData.SetProjectError([Exception])
 
                 ' Error number
                 mvarNumber = Err.Number
