@@ -148,14 +148,17 @@ Namespace Files
         Public Sub New()
             MyBase.New()
 
-            ' This watcher has no path, so it reports nothing until one is set through the public
-            ' mvarWatcher member.
+            ' This watcher has no path, so it reports nothing until one is set and raising events
+            ' is turned on through the public mvarWatcher member.
             mvarWatcher = New System.IO.FileSystemWatcher
-            mvarWatcher.EnableRaisingEvents = True
+            mvarWatcher.EnableRaisingEvents = False
 
-            ' Only Created, Renamed and Deleted are hooked below, so edits to a file's content
+            ' Only Created, Renamed, Deleted and Error are hooked below, so edits to a file's content
             ' raise no event.
             mvarWatcher.IncludeSubdirectories = False
+
+            'Monitor the watcher for errors
+            AddHandler mvarWatcher.Error, AddressOf FileError
 
             'Monitor this file for creation
             AddHandler mvarWatcher.Created, AddressOf FileCreated
@@ -181,9 +184,12 @@ Namespace Files
                 mvarWatcher = New System.IO.FileSystemWatcher
             End If
 
-            mvarWatcher.EnableRaisingEvents = True
+            mvarWatcher.EnableRaisingEvents = Not Path = ""
 
             mvarWatcher.IncludeSubdirectories = False
+
+            'Monitor the watcher for errors
+            AddHandler mvarWatcher.Error, AddressOf FileError
 
             'Monitor this file for creation
             AddHandler mvarWatcher.Created, AddressOf FileCreated
@@ -206,11 +212,14 @@ Namespace Files
                 mvarWatcher = New System.IO.FileSystemWatcher
             End If
 
-            mvarWatcher.EnableRaisingEvents = True
+            mvarWatcher.EnableRaisingEvents = Not Path = ""
 
             ' Recursive maps straight to IncludeSubdirectories. The other constructors always
             ' watch the top folder only.
             mvarWatcher.IncludeSubdirectories = Recursive
+
+            'Monitor the watcher for errors
+            AddHandler mvarWatcher.Error, AddressOf FileError
 
             'Monitor this file for creation
             AddHandler mvarWatcher.Created, AddressOf FileCreated
