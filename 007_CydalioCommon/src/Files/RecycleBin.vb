@@ -9,7 +9,7 @@ Namespace Files
         Private Const FOF_NOCONFIRMATION As Short = &H10S
 
         ''' <summary>
-        ''' Returns False when the file is missing or the shell call throws, otherwise True.
+        ''' Returns False when the file is missing or the shell call fails or throws, otherwise True.
         ''' </summary>
         Public Shared Function FileDelete(ByRef Filename As String, ByVal ShowDialogOnError As Boolean) As Boolean
             Dim FileOp As SHFILEOPSTRUCT
@@ -32,8 +32,7 @@ Namespace Files
             End If
             FileOp.pTo = vbNullChar
             Try
-                SHFileOperation(FileOp)
-                Return True
+                Return (SHFileOperation(FileOp) = 0)
             Catch ex As Exception
                 If ShowDialogOnError Then MsgBox(ex.Message)
                 Return False
