@@ -4,13 +4,13 @@ Namespace Files
     ''' Public.
     ''' </summary>
     Friend Structure SHFILEOPSTRUCT
-        Dim hwnd As Integer
+        Dim hwnd As IntPtr
         Dim wFunc As Integer
         Dim pFrom As String
         Dim pTo As String
         Dim fFlags As Short
         Dim fAnyOperationsAborted As Boolean
-        Dim hNameMappings As Integer
+        Dim hNameMappings As IntPtr
         Dim lpszProgressTitle As String
     End Structure
 End Namespace
