@@ -78,7 +78,15 @@ Namespace Files
 
             ' If already started once don't start again
             If Not Me.mvarIsStarted Then
-                Me.SearchDir(Me.mvarStartPath)
+                Me.mvarIsStarted = True
+                Try
+                    Me.SearchDir(Me.mvarStartPath)
+                Catch
+                    Me.mvarIsStarted = False
+                    Throw
+                End Try
+            Else
+                Return
             End If
 
             ' Finish passes the same list that FoundFiles returns. It is never cleared, so a
