@@ -372,9 +372,11 @@ Namespace Files
 
             ' The target mode is fixed by the method called, so any earlier ToFile value is
             ' overridden.
+            WaitForPreviousDownload()
             mvarDownLoadInfo.TargetFilename = False
             ResetDownLoadInfo()
-            ' Each call starts a new thread that reads and writes the same mvarDownLoadInfo. The
+            ' Each call first waits for any earlier download thread to finish, then starts a new
+            ' thread that reads and writes mvarDownLoadInfo. The
             ' method returns immediately, before any data has arrived.
             mvarDownLoadInfo.ClientThread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf DownloadThread))
             mvarDownLoadInfo.ClientThread.Name = mvarDownLoadInfo.ThreadName
@@ -387,6 +389,7 @@ Namespace Files
         ''' <remarks></remarks>
         Public Sub DownloadToFile()
 
+            WaitForPreviousDownload()
             mvarDownLoadInfo.TargetFilename = True
             ResetDownLoadInfo()
             mvarDownLoadInfo.ClientThread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf DownloadThread))
@@ -396,6 +399,12 @@ Namespace Files
         End Sub
 #End Region
 #Region "Private Methods"
+        Private Sub WaitForPreviousDownload()
+            Dim Previous As System.Threading.Thread = mvarDownLoadInfo.ClientThread
+            If Previous IsNot Nothing AndAlso Previous IsNot System.Threading.Thread.CurrentThread Then
+                Previous.Join()
+            End If
+        End Sub
         Private Sub DownloadThread()
 
             Try
@@ -407,6 +416,8 @@ Namespace Files
                 Dim FileOut As FileStream
                 Dim httpclient As HttpWebRequest
                 Dim httpwebresponse As HttpWebResponse
+                Dim TextDecoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
+                Dim Chars() As Char
 
                 ' ResetDownLoadInfo clears Abort before the thread starts. So this only catches an
                 ' Abort set between Start and this point, and it exits without raising any event.
@@ -416,6 +427,7 @@ Namespace Files
                 ' ReDim takes the upper bound, so the buffer holds BufferSize + 1 bytes. With the
                 ' default 1024 that is 1025 bytes, while each read below asks for at most 1023.
                 ReDim Buffer(mvarDownLoadInfo.BufferSize)
+                ReDim Chars(System.Text.Encoding.UTF8.GetMaxCharCount(mvarDownLoadInfo.BufferSize))
 
                 Request = CType(WebRequest.Create(mvarDownLoadInfo.RemoteFilename), HttpWebRequest)
                 httpclient = Request
@@ -430,6 +442,7 @@ Namespace Files
                 ' response properties below are filled only for successful responses. Failures
                 ' arrive through DownloadError with those properties still reset.
                 Response = CType(Request.GetResponse(), HttpWebResponse)
+                Try
                 ResponseStream = Response.GetResponseStream()
                 httpwebresponse = Response
                 mvarDownLoadInfo.ContentEncoding = httpwebresponse.ContentEncoding
@@ -468,11 +481,11 @@ Namespace Files
                     mvarDownLoadInfo.BytesRead = ResponseStream.Read(Buffer, 0, mvarDownLoadInfo.BufferSize - 1)
                     mvarDownLoadInfo.FilePosition = mvarDownLoadInfo.FilePosition + mvarDownLoadInfo.BytesRead
 
-                    HtmlBuffer = System.Text.Encoding.ASCII.GetString(Buffer)
-                    ' ASCII decoding yields one character per byte, so keeping the first BytesRead
-                    ' characters drops the stale bytes left in the buffer by earlier, longer
-                    ' reads. When BytesRead is 0 this is empty and nothing is appended.
-                    HtmlBuffer = Mid(HtmlBuffer, 1, Me.BytesRead)
+                    ' Only the first BytesRead bytes are decoded, which drops the stale bytes left
+                    ' in the buffer by earlier, longer reads. The decoder keeps a character split
+                    ' across reads until its remaining bytes arrive. When BytesRead is 0 this is
+                    ' empty and nothing is appended.
+                    HtmlBuffer = New String(Chars, 0, TextDecoder.GetChars(Buffer, 0, mvarDownLoadInfo.BytesRead, Chars, 0))
                     If mvarDownLoadInfo.TargetFilename = False Then
                         ' String concatenation copies the whole accumulated text on every chunk,
                         ' so cost grows with the square of the number of chunks for large
@@ -484,8 +497,11 @@ Namespace Files
                         ' first. The file is opened and closed on every chunk, including the final
                         ' zero-byte pass.
                         FileOut = New FileStream(mvarDownLoadInfo.LocalFilename, FileMode.Append, FileAccess.Write)
-                        FileOut.Write(Buffer, 0, mvarDownLoadInfo.BytesRead)
-                        FileOut.Close()
+                        Try
+                            FileOut.Write(Buffer, 0, mvarDownLoadInfo.BytesRead)
+                        Finally
+                            FileOut.Close()
+                        End Try
                     End If
 
                     ' This is also raised for the final zero-byte read, so a handler sees Position
@@ -494,12 +510,14 @@ Namespace Files
 
                 Loop While (mvarDownLoadInfo.BytesRead <> 0)
 
-                ' This is reached after both a normal end and an Abort. An exception thrown
-                ' earlier skips it and goes straight to DownloadError.
-                ResponseStream.Close()
-                Response.Close()
-                Response = Nothing
-                ResponseStream = Nothing
+                Finally
+                    ' This is reached after a normal end, an Abort and an exception. An exception
+                    ' then skips DownloadComplete and goes straight to DownloadError.
+                    If ResponseStream IsNot Nothing Then ResponseStream.Close()
+                    Response.Close()
+                    Response = Nothing
+                    ResponseStream = Nothing
+                End Try
 
                 RaiseEvent DownloadComplete()
             Catch ex As Exception
