@@ -147,10 +147,10 @@ Namespace Graph
                     Dim childNode As System.Xml.XmlElement
                     Dim childString As String
 
-                    ' Every child must be an element. A comment or text child fails the cast to
-                    ' XmlElement, the exception is caught at the end, and the sections after it
-                    ' are not loaded from the XML.
-                    For Each childNode In mvarItemRoot.ChildNodes
+                    ' Children that are not elements, such as comments or text, are skipped.
+                    For Each childXmlNode As System.Xml.XmlNode In mvarItemRoot.ChildNodes
+                        childNode = TryCast(childXmlNode, System.Xml.XmlElement)
+                        If childNode Is Nothing Then Continue For
                         childString = childNode.Name
 
                         ' Names are matched case-sensitively, and unknown names are ignored. If
