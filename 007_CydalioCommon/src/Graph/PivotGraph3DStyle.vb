@@ -448,9 +448,9 @@ Namespace Graph
 
             ' Set default value for variable
             Dim myFontName As String
-            ' This is held as an Integer, so a fractional size written by BuildString, such as
-            ' 8.25, is rounded to a whole number by CInt.
-            Dim myFontSize As Integer
+            ' This is held as a Single, so a fractional size written by BuildString, such as
+            ' 8.25, is kept as it was written.
+            Dim myFontSize As Single
             Dim myFontStyle As FontStyle
             Dim myGraphicsUnit As GraphicsUnit
 
@@ -532,7 +532,7 @@ Namespace Graph
                                 ls(i) = ls(i).Replace("FontSize:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myFontSize = CInt(ls(i))
+                                    myFontSize = CSng(ls(i))
                                 End If
 
                             Case ls(i).Contains("FontStyle:")
@@ -540,8 +540,8 @@ Namespace Graph
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
                                     ' The name is compared upper-cased, so "bold" and "BOLD" both
-                                    ' match. Only a single style name is recognised. Text that
-                                    ' names no single member, such as "Bold, Italic", leaves the
+                                    ' match. Combined names such as "Bold, Italic" are read as a
+                                    ' set of flags. Text that names no member leaves the
                                     ' previous style in place.
                                     myFontStyleText = ls(i).ToUpper
                                     Select Case myFontStyleText
@@ -555,6 +555,11 @@ Namespace Graph
                                             myFontStyle = FontStyle.Strikeout
                                         Case FontStyle.Underline.ToString.ToUpper
                                             myFontStyle = FontStyle.Underline
+                                        Case Else
+                                            Dim loCombinedStyle As FontStyle
+                                            If [Enum].TryParse(ls(i).Trim, True, loCombinedStyle) Then
+                                                myFontStyle = loCombinedStyle
+                                            End If
                                     End Select
                                 End If
 
