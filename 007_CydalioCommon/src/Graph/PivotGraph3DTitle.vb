@@ -192,8 +192,8 @@ Namespace Graph
             myVisibleBoolean = Me.Visible
 
             Try
-                ' Segments are cut at every ';', so a caption is read back only up to its first
-                ' ';'.
+                ' Segments are cut at every ';'. The segments after a caption, up to the next
+                ' field, are joined back into it.
                 myArray = MyString.Split(CChar(";"))
 
                 If myArray Is Nothing Then
@@ -212,24 +212,27 @@ Namespace Graph
 
                 For i = myLowerBound To myUpperBound
                     If myArray(i) <> "" Then
-                        ' Keys are tested in this order against the whole segment, so a segment
-                        ' containing "Compass:" anywhere is treated as the compass field.
+                        ' Keys are tested in this order against the start of the segment.
                         Select Case True
-                            Case myArray(i).Contains("Compass:")
+                            Case myArray(i).StartsWith("Compass:")
                                 myArray(i) = myArray(i).Replace("Compass:", "")
                                 myArray(i) = myArray(i).Replace(";", "")
                                 If myArray(i) <> "" Then
                                     myValue = XmlConvert.ToInt32(myArray(i))
                                 End If
 
-                            Case myArray(i).Contains("Text:")
+                            Case myArray(i).StartsWith("Text:")
                                 myArray(i) = myArray(i).Replace("Text:", "")
                                 myArray(i) = myArray(i).Replace(";", "")
+                                Do While i + 1 < myUpperBound AndAlso Not myArray(i + 1).StartsWith("Visible:") AndAlso Not myArray(i + 1).StartsWith("Compass:")
+                                    i += 1
+                                    myArray(i) = myArray(i - 1) & ";" & myArray(i)
+                                Loop
                                 If myArray(i) <> "" Then
                                     myFormula = myArray(i)
                                 End If
 
-                            Case myArray(i).Contains("Visible:")
+                            Case myArray(i).StartsWith("Visible:")
                                 myArray(i) = myArray(i).Replace("Visible:", "")
                                 myArray(i) = myArray(i).Replace(";", "")
                                 If myArray(i) <> "" Then
