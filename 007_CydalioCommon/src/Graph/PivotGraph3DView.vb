@@ -330,6 +330,7 @@ Public Class PivotGraph3DView
         MyValue = MyValue & "RotationY:" & XmlConvert.ToString(mvarRotationY) & ";"
         MyValue = MyValue & "RotationZ:" & XmlConvert.ToString(mvarRotationZ) & ";"
         MyValue = MyValue & "TextRotation:" & XmlConvert.ToString(mvarTextRotation) & ";"
+        MyValue = MyValue & "View3D:" & XmlConvert.ToString(mvarView3D) & ";"
         MyValue = MyValue & "XScale:" & XmlConvert.ToString(mvarXScale) & ";"
         MyValue = MyValue & "YScale:" & XmlConvert.ToString(mvarYScale) & ";"
         Return MyValue
@@ -467,6 +468,12 @@ Public Class PivotGraph3DView
                             MyData(I) = MyData(I).Replace(";", "")
                             If MyData(I) <> "" Then
                                 lTextRotation = XmlConvert.ToInt32(MyData(I))
+                            End If
+                        Case MyData(I).Contains("View3D:")
+                            MyData(I) = MyData(I).Replace("View3D:", "")
+                            MyData(I) = MyData(I).Replace(";", "")
+                            If MyData(I) <> "" Then
+                                lView3D = XmlConvert.ToInt32(MyData(I))
                             End If
                         Case MyData(I).Contains("XScale:")
                             MyData(I) = MyData(I).Replace("XScale:", "")
