@@ -34,7 +34,7 @@ Public Class PivotGraphChartArea
     End Sub
     ''' <summary>
     ''' Copies are built against the given setting, and each axis gets the new chart area as its
-    ''' owner. Y2 is not copied, so the copy builds a fresh default Y2 on first access.
+    ''' owner. Y2 is copied in the same way as the other axes.
     ''' </summary>
     Friend Function Clone(ByRef MyPivotGraphSetting As PivotGraphSetting) As PivotGraphChartArea
         Dim MyPivotGraphChartArea As New PivotGraphChartArea(MyPivotGraphSetting)
@@ -45,6 +45,7 @@ Public Class PivotGraphChartArea
         MyPivotGraphChartArea.mvarPivotGraphStyle = CType(Me.PivotGraphStyle, PivotGraphStyle).Clone(MyPivotGraphSetting)
         MyPivotGraphChartArea.mvarPivotGraphChartAreaAxisX = CType(Me.PivotGraphChartAreaAxisX, PivotGraphChartAreaAxis).Clone(MyPivotGraphChartArea)
         MyPivotGraphChartArea.mvarPivotGraphChartAreaAxisY = CType(Me.PivotGraphChartAreaAxisY, PivotGraphChartAreaAxis).Clone(MyPivotGraphChartArea)
+        MyPivotGraphChartArea.mvarPivotGraphChartAreaAxisY2 = CType(Me.PivotGraphChartAreaAxisY2, PivotGraphChartAreaAxis).Clone(MyPivotGraphChartArea)
 
 
         Return MyPivotGraphChartArea
