@@ -67,6 +67,7 @@ Public Class PivotGraphChartDataSeries
         Dim cdataNode As XmlCDataSection = Nothing
         Dim currentNode As XmlNode = Nothing
         Dim currentPivotGraphSeries As PivotGraphSeries = Nothing
+        Dim SeriesIndex As Integer = -1
         Try
 
             ' Exit Function here returns False, the same as a failure.
@@ -78,6 +79,8 @@ Public Class PivotGraphChartDataSeries
                 currentNode = MySourceNode.ChildNodes(CurrentRow)
 
                 If Not currentNode.Name.Equals("Series") Then Continue For
+                SeriesIndex += 1
+                If SeriesIndex > 49 Then Exit For
                 If currentNode.ChildNodes Is Nothing Then Continue For
                 If currentNode.ChildNodes.Count <= 0 Then Continue For
 
@@ -89,10 +92,9 @@ Public Class PivotGraphChartDataSeries
                 End If
 
                 If cdataNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(cdataNode.Value) Then
-                    ' The index is the child's position among all child nodes, not a count of
-                    ' Series nodes, so other children shift it. Positions above 49 all land on
-                    ' series 49.
-                    currentPivotGraphSeries = Series(CurrentRow)
+                    ' The index is a count of Series nodes, so other children do not shift it.
+                    ' Series nodes after the fiftieth are not read.
+                    currentPivotGraphSeries = Series(SeriesIndex)
                     If currentPivotGraphSeries IsNot Nothing Then
                         currentPivotGraphSeries.ParseString(cdataNode.Value)
                     End If
