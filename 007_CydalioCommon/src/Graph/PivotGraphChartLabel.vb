@@ -87,7 +87,7 @@ Public Class PivotGraphChartLabel
                 mvarItemRoot.AppendChild(TempItem)
 
                 TempItem = mvarItemRoot.OwnerDocument.CreateElement( _
-                                    GetType(PivotGraphLegendProperty).Name)
+                                    GetType(PivotGraphLabelProperty).Name)
                 mvarItemRoot.AppendChild(TempItem)
 
             End If
