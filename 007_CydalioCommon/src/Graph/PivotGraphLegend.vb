@@ -57,7 +57,10 @@ Namespace Graph
                 End If
 
                 If mvarItemRoot.ChildNodes.Count > 0 Then
-                    For Each objItemRootElement In mvarItemRoot.ChildNodes
+                    ' Children that are not elements, such as comments or text, are skipped.
+                    For Each objItemRootNode As System.Xml.XmlNode In mvarItemRoot.ChildNodes
+                        objItemRootElement = TryCast(objItemRootNode, System.Xml.XmlElement)
+                        If objItemRootElement Is Nothing Then Continue For
                         strItemPrevName = objItemRootElement.Name
                         ' A repeated child name replaces the earlier instance, so the last one
                         ' wins.
