@@ -100,10 +100,11 @@ Public Class PivotGraphSetting
             End If
 
             If mvarItemRoot.ChildNodes.Count > 0 Then
-                ' Each child is cast to XmlElement, so a comment or text child throws, and the
-                ' catch below then skips the rest of this block, including the missing-section
-                ' step. When two children share a name, the later one wins.
-                For Each myElement In mvarItemRoot.ChildNodes
+                ' Children that are not elements, such as comments or text, are skipped. When two
+                ' children share a name, the later one wins.
+                For Each myNode As Xml.XmlNode In mvarItemRoot.ChildNodes
+                    myElement = TryCast(myNode, Xml.XmlElement)
+                    If myElement Is Nothing Then Continue For
                     MyName = myElement.Name
                     If (MyName = GetType(PivotGraphChart).Name) Then
                         mvarPivotGraphChart = New PivotGraphChart(Me, myElement)
@@ -228,17 +229,17 @@ Public Class PivotGraphSetting
             Else
                 mvarIsNothing = (mvarItemRoot.Attributes.Count <= 0)
                 If (Not mvarIsNothing) Then
-                    ' Only the first attribute is read, and its name must be "name" in lower case.
-                    ' For example, <PivotGraphSetting id="1" name="Sales"> reads as "".
-                    mvarIsNothing = (mvarItemRoot.Attributes.Item(0).Name <> "name")
+                    ' The attribute named "name" in lower case is read, wherever it stands.
+                    ' For example, <PivotGraphSetting id="1" name="Sales"> reads as "Sales".
+                    mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name") Is Nothing)
                     If (Not mvarIsNothing) Then
-                        mvarIsNothing = (mvarItemRoot.Attributes.Item(0).Value Is Nothing)
+                        mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name").Value Is Nothing)
                         If (Not mvarIsNothing) Then
                             ' A name of only whitespace reads as "". A real name is returned
                             ' untrimmed, so " Sales " stays " Sales ".
-                            mvarIsNothing = (mvarItemRoot.Attributes.Item(0).Value.Trim() = "")
+                            mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name").Value.Trim() = "")
                             If (Not mvarIsNothing) Then
-                                mvarItemName = CType(mvarItemRoot.Attributes.Item(0).Value, String)
+                                mvarItemName = CType(mvarItemRoot.Attributes.ItemOf("name").Value, String)
                             Else
                                 mvarItemName = ""
                             End If
