@@ -390,7 +390,7 @@ Namespace Graph
             ' The family name is written as it stands. It must not contain ";", since ParseString
             ' splits on that character.
             lovBuild &= "FontFamily:" & Me.Font.FontFamily.Name & ";"
-            lovBuild &= "FontSize:" & Me.Font.Size.ToString & ";"
+            lovBuild &= "FontSize:" & Me.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";"
             lovBuild &= "FontStyle:" & CType(Me.Font.Style, System.Drawing.FontStyle).ToString & ";"
             lovBuild &= "GraphicsUnit:" & CType(Me.Font.Unit, System.Drawing.GraphicsUnit).ToString & ";"
             lovBuild &= "ForeColor:" & ColorTranslator.ToOle(Me.ForeColor).ToString & ";"
@@ -532,7 +532,9 @@ Namespace Graph
                                 ls(i) = ls(i).Replace("FontSize:", "")
                                 ls(i) = ls(i).Replace(";", "")
                                 If ls(i) <> "" Then
-                                    myFontSize = CSng(ls(i))
+                                    If Not Single.TryParse(ls(i), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, myFontSize) Then
+                                        myFontSize = CSng(ls(i))
+                                    End If
                                 End If
 
                             Case ls(i).Contains("FontStyle:")

@@ -137,9 +137,9 @@ Namespace Graph
             SourceString = SourceString & "BackColor1:" & ColorTranslator.ToOle(Me.BackColor1).ToString & ";"
             SourceString = SourceString & "BackColor2:" & ColorTranslator.ToOle(Me.BackColor2).ToString & ";"
             SourceString = SourceString & "FontFamily:" & Me.Font.FontFamily.Name & ";"
-            ' The size is written with its fraction and in the current culture's number format,
-            ' while ParseString reads it back as a whole number.
-            SourceString = SourceString & "FontSize:" & Me.Font.Size.ToString & ";"
+            ' The size is written with its fraction and in the invariant number format, which
+            ' ParseString reads back first.
+            SourceString = SourceString & "FontSize:" & Me.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";"
             ' The style and unit are written as enum names, which ParseString compares without
             ' regard to case.
             SourceString = SourceString & "FontStyle:" & Me.Font.Style.ToString & ";"
@@ -202,7 +202,7 @@ Namespace Graph
             ' without FontFamily or FontSize therefore resets them to Tahoma 8. Style, unit and
             ' every other value keep their current setting when their key is missing.
             Dim mfontName As String = "Tahoma"
-            Dim mfontSize As Integer = 8
+            Dim mfontSize As Single = 8
             Dim mfontStyle As FontStyle = Me.Font.Style
             Dim mfontUnit As GraphicsUnit = Me.Font.Unit
             Dim mBackColor1 As Color = Me.BackColor1
@@ -253,10 +253,11 @@ Namespace Graph
                                 [ParamArray](i) = [ParamArray](i).Replace("FontSize:", "")
                                 [ParamArray](i) = [ParamArray](i).Replace(";", "")
                                 If [ParamArray](i) <> "" Then
-                                    ' The size is held as an Integer, so CInt rounds what
-                                    ' BuildString wrote. "FontSize:8.25" gives 8, and "8.5" also
-                                    ' gives 8 because halves round to even.
-                                    mfontSize = CInt([ParamArray](i))
+                                    ' The size keeps its fraction. The invariant format is tried
+                                    ' first, then the current culture's format.
+                                    If Not Single.TryParse([ParamArray](i), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, mfontSize) Then
+                                        mfontSize = CSng([ParamArray](i))
+                                    End If
                                 End If
 
                             Case [ParamArray](i).Contains("FontStyle:")
@@ -265,9 +266,9 @@ Namespace Graph
                                 If [ParamArray](i) <> "" Then
                                     mstr = [ParamArray](i).ToUpper
 
-                                    ' Only a single style name matches. A combined value as
-                                    ' ToString writes it, such as "Bold, Italic", matches none of
-                                    ' these and the previous style stays.
+                                    ' A single style name matches one branch. A combined value as
+                                    ' ToString writes it, such as "Bold, Italic", is read as a
+                                    ' whole; if it cannot be read the previous style stays.
                                     If mstr = FontStyle.Bold.ToString.ToUpper Then
                                         mfontStyle = FontStyle.Bold
                                     ElseIf mstr = FontStyle.Italic.ToString.ToUpper Then
@@ -278,6 +279,11 @@ Namespace Graph
                                         mfontStyle = FontStyle.Strikeout
                                     ElseIf mstr = FontStyle.Underline.ToString.ToUpper Then
                                         mfontStyle = FontStyle.Underline
+                                    ElseIf mstr.Contains(",") Then
+                                        Try
+                                            mfontStyle = CType([Enum].Parse(GetType(FontStyle), mstr, True), FontStyle)
+                                        Catch
+                                        End Try
                                     End If
                                 End If
 
