@@ -85,7 +85,7 @@ Namespace Graph
                 Title = mvarTitle
             End Get
             Set(ByVal value As String)
-                If mvarTitle.Equals(value) = False Then
+                If String.Equals(mvarTitle, value) = False Then
                     mvarTitle = value
                     Me.SaveDocument()
                 End If
