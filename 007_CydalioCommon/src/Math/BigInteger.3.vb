@@ -181,7 +181,7 @@ Namespace Math
                     MyTempBigInt = Multiply(MyTempBigInt, TenBigInt, 0)
                     ' Once the power of ten overflows the width, the remaining digits cannot be
                     ' represented.
-                    If MyTempBigInt.LossOfPrecision Then
+                    If Index_Renamed > Counter AndAlso MyTempBigInt.LossOfPrecision Then
                         MyBigInt.mvarLossOfPrecision = True
                         Exit For
                     End If
