@@ -235,8 +235,8 @@ Namespace Math
 
             End Select ' Select Case Sign
 
-            ' Iterations = (mvarBitSize-1)/3.5 (in English)
-            Iterations = CInt((mvarBitSize - 1) / 3.5)
+            ' Iterations = (digits needed for mvarBitSize bits) - 1, at log10(2) digits per bit
+            Iterations = CInt(Global.System.Math.Ceiling(mvarBitSize * Global.System.Math.Log10(2))) - 1
 
             Ten.mvarByteArray(0) = 10
 
@@ -249,7 +249,7 @@ Namespace Math
                 IntTemp = Remainder.mvarByteArray(0)
 
                 ' Exactly Iterations + 1 digits are produced, so leading zeros stay. For 8 bits,
-                ' CInt(7 / 3.5) = 2 gives three digits, so 255 prints as "255" and 5 as "005".
+                ' Ceiling(8 * log10(2)) - 1 = 2 gives three digits, so 255 prints as "255" and 5 as "005".
                 returnValue = CStr(IntTemp) & returnValue
 
                 ' Modulus and Divide both read Temp, so the digit must be taken before Temp is
