@@ -258,6 +258,7 @@ Partial Public Class BigInteger
         'Multiplication with zero gives zero
         CheckOut = bnA.IsEmpty() Or bnB.IsEmpty()
         If CheckOut Then
+            Call bnD.Lengthen(da)
             Return bnD
         End If
         'Perform the multiplication operation
