@@ -234,7 +234,7 @@ Partial Public Class BigInteger
             BigIntegerB = BigInteger.Subtract(BigIntegerB, constant, 0)
         Loop
 
-        Check = OverflowFlag Or BigInteger.HighBit(result) - 1 > bigLength
+        Check = OverflowFlag Or BigInteger.HighBit(result) + 1 > bigLength
         If Check Then
             result.mvarOverflow = True
         End If
