@@ -164,6 +164,10 @@ Partial Public Class BigInteger
 
         SetSize(LeftPart.mvarBitSize * 2)
 
+        For index = 0 To mvarLastByte
+            mvarByteArray(index) = 0
+        Next index
+
         For index = 0 To RightPart.MaxByte()
             mvarByteArray(index) = RightPart.mvarByteArray(index)
         Next index
