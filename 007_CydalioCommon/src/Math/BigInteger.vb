@@ -79,6 +79,7 @@ Namespace Math
                 mvarByteArray(j) = i.mvarByteArray(j)
             Next
             mvarLossOfPrecision = i.mvarLossOfPrecision
+            mvarOverflow = i.mvarOverflow
         End Sub
 
         ' Initializes the internal byte array with an
@@ -151,11 +152,14 @@ Namespace Math
             Next
 
             result.mvarLossOfPrecision = False
-            ' Any non-zero source byte past the copied range means the value did not fit. Int 300
+            ' Any source byte past the copied range other than the sign fill (00, or FF for a
+            ' negative value whose last kept byte still has its sign bit) means the value did
+            ' not fit. Int 300
             ' at Size 8 gives bytes 2C 01 00 00; only 2C is kept and 01 sets the flag.
             If i < UBound(byteArray, 1) Then
+                If Int < 0 AndAlso (byteArray(i) And &H80) = 0 Then result.mvarLossOfPrecision = True
                 For j = i + 1 To UBound(byteArray, 1)
-                    If byteArray(j) <> 0 Then
+                    If byteArray(j) <> CByte(IIf(Int < 0, &HFF, 0)) Then
                         result.mvarLossOfPrecision = True
                         Exit For
                     End If
@@ -199,8 +203,9 @@ Namespace Math
             ' set the precision error to false.
             result.mvarLossOfPrecision = False
             If i < UBound(byteArray, 1) Then
+                If Lng < 0 AndAlso (byteArray(i) And &H80) = 0 Then result.mvarLossOfPrecision = True
                 For j = i + 1 To UBound(byteArray, 1)
-                    If byteArray(j) <> 0 Then
+                    If byteArray(j) <> CByte(IIf(Lng < 0, &HFF, 0)) Then
                         ' set precision warning.
                         result.mvarLossOfPrecision = True
                         Exit For
