@@ -119,26 +119,28 @@ Public Class ComplexNumbers
             Do While c(i) > PI
                 c(i) = c(i) - 2 * PI
             Loop
-            Do While c(i) < PI
+            Do While c(i) < -PI
                 c(i) = c(i) + 2 * PI
             Loop
         Next
 
-        ' The checks run in this order, so a later match overrides an earlier one; if none match,
-        ' r keeps its default of 0.
-        If c(0) = c(2) Then
-            r = c(0)
-        End If
+        ' The checks run in this order and the closest pair wins; on a tie a later pair overrides
+        ' an earlier one.
+        Dim d As Double = System.Math.Abs(c(0) - c(2))
+        r = c(0)
 
-        If c(1) = c(2) Then
+        If System.Math.Abs(c(1) - c(2)) <= d Then
+            d = System.Math.Abs(c(1) - c(2))
             r = c(1)
         End If
 
-        If c(0) = c(3) Then
+        If System.Math.Abs(c(0) - c(3)) <= d Then
+            d = System.Math.Abs(c(0) - c(3))
             r = c(0)
         End If
 
-        If c(1) = c(3) Then
+        If System.Math.Abs(c(1) - c(3)) <= d Then
+            d = System.Math.Abs(c(1) - c(3))
             r = c(1)
         End If
 
