@@ -14,8 +14,9 @@ Namespace Math.NumericLibrary1
 #Region "Members"
 
         ''' <summary>
-        ''' Caps the series loop in IncompleteGamma; the loop usually stops here, since its early
-        ''' exit needs a term to shrink below Double.Epsilon.
+        ''' Caps the series and continued fraction loops in IncompleteGamma and the Newton steps in
+        ''' InverseError; the series loop usually stops here, since its early exit needs a term to
+        ''' shrink below Double.Epsilon.
         ''' </summary>
         Private Const MAX_ITERATIONS As Integer = 169
 
@@ -87,6 +88,9 @@ Namespace Math.NumericLibrary1
                 _Value = 0
             ElseIf Double.IsPositiveInfinity(X) Then
                 _Value = 1
+            ElseIf X >= A + 1 Then
+                ' From A+1 upward the series needs too many terms, so 1 - Q(A,X) is used instead.
+                _Value = 1 - UpperIncompleteGammaFraction(A, X)
             Else
                 ' Series for the regularized lower incomplete gamma P(A,X), so results run from 0
                 ' to 1; each term is the previous times X/(A+i).
@@ -100,6 +104,27 @@ Namespace Math.NumericLibrary1
                 _Value = _sum * Exp(-X + A * Log(X) - LnGamma(A))
             End If
             Return _Value
+        End Function
+
+        ''' <summary>
+        ''' Regularized upper incomplete gamma Q(A,X) from its continued fraction (modified Lentz),
+        ''' used when X is at least A+1.
+        ''' </summary>
+        Private Shared Function UpperIncompleteGammaFraction(ByVal A As Double, ByVal X As Double) As Double
+            Dim b As Double = X + 1 - A
+            Dim c As Double = Double.MaxValue
+            Dim d As Double = 1 / b
+            Dim h As Double = d
+            For i As Integer = 1 To MAX_ITERATIONS
+                Dim an As Double = -i * (i - A)
+                b += 2
+                d = 1 / (an * d + b)
+                c = b + an / c
+                Dim nextH As Double = h * d * c
+                If nextH = h Then Exit For
+                h = nextH
+            Next
+            Return h * Exp(-X + A * Log(X) - LnGamma(A))
         End Function
 
 #End Region
@@ -146,9 +171,16 @@ Namespace Math.NumericLibrary1
             If X = 0 Then Return 0
             If X = 1 Then Return Double.PositiveInfinity
             If X < 0 Then
-                _Value = -IncompleteGamma(0.5, X * X)
+                _Value = -InverseError(-X)
             Else
-                _Value = 1 - IncompleteGamma(0.5, X * X)
+                ' Newton's method on Erf, starting at 0; Erf is concave for positive arguments,
+                ' so the steps climb to the root without passing it.
+                _Value = 0
+                For i As Integer = 1 To MAX_ITERATIONS
+                    Dim nextValue As Double = _Value - (Erf(_Value) - X) / (2 / Sqrt(PI) * Exp(-_Value * _Value))
+                    If nextValue = _Value Then Exit For
+                    _Value = nextValue
+                Next
             End If
             Return _Value
         End Function
@@ -188,9 +220,10 @@ Namespace Math.NumericLibrary1
             If K = N Then Return 1
             ' Without this, N-K = -1 would make LnFactorial return NaN.
             If K = N + 1 Then Return 0
-            If K = 2 Then Return (N - 1) * N / 2
-            If K = 3 Then Return (N - 2) * (N - 1) * N / 6
-            If K = 4 Then Return (N - 3) * (N - 2) * (N - 1) * N / 24
+            If K = 2 Then Return CDbl(N - 1) * N / 2
+            If K = 3 Then Return CDbl(N - 2) * (N - 1) * N / 6
+            If K = 4 Then Return CDbl(N - 3) * (N - 2) * (N - 1) * N / 24
+            If K > N Then Return 0
             ' Floor(0.5 + x) rounds to the nearest integer; for N=10, K=5 the exponent gives about
             ' 251.99, rounded to 252.
             Return Floor(0.5 + Exp(LnFactorial(N) - LnFactorial(K) - LnFactorial(N - K)))

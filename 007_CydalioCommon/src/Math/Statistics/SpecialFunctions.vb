@@ -150,11 +150,13 @@ Namespace Math.Statistics
 				' Choosing N + 1 items from N is impossible, so the result is 0.
 				Return 0.0
 			ElseIf K = 2 Then
-				Return ((N - 1) * N) / 2.0
+				Return (CDbl(N - 1) * N) / 2.0
 			ElseIf K = 3 Then
-				Return ((N - 2) * (N - 1) * N) / 6.0
+				Return (CDbl(N - 2) * (N - 1) * N) / 6.0
 			ElseIf K = 4 Then
-				Return ((N - 3) * (N - 2) * (N - 1) * N) / 24.0
+				Return (CDbl(N - 3) * (N - 2) * (N - 1) * N) / 24.0
+			ElseIf K > N Then
+				Return 0.0
 			Else
 				' Rounding to the nearest integer removes the error of the log-space computation.
 				' For N = 10, K = 5: exp(ln 3628800 - 2 ln 120) = 252.
@@ -326,7 +328,8 @@ Namespace Math.Statistics
 		''' <param name="A">Order of the function.</param>
 		''' <param name="X">Upper limit of integration.</param>
 		''' <remarks>
-		''' Uses the power series expansion of the function.
+		''' Uses the power series expansion of the function, or for X at least A + 1 its
+		''' continued fraction.
 		''' </remarks>
 		Public Shared Function GammaIncomplete(ByVal A As Double, ByVal X As Double) As Double
 
@@ -349,6 +352,25 @@ Namespace Math.Statistics
 
 			' Compute the prefactor x^a e^-x / Gamma(a).
 			pn = System.Math.Exp(-X + A * System.Math.Log(X) - LnGamma(A))
+
+			' From A + 1 upward the series needs too many terms, so 1 - Q(A, X) is used instead,
+			' Q from its continued fraction (modified Lentz).
+			If X >= A + 1.0 Then
+				Dim b As Double = X + 1.0 - A
+				Dim c As Double = Double.MaxValue
+				Dim d As Double = 1.0 / b
+				Dim h As Double = d
+				Dim an As Double
+				For n = 1 To MAX_ITERATIONS
+					an = -n * (n - A)
+					b += 2.0
+					d = 1.0 / (an * d + b)
+					c = b + an / c
+					If h * d * c = h Then Exit For
+					h *= d * c
+				Next
+				Return 1.0 - h * pn
+			End If
 
 			' Calculate the sum of the expansion for gammaIncomplete.
 			ans = 1.0 / A
