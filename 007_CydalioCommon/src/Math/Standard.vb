@@ -46,9 +46,9 @@ Namespace Math
             ' from running. For |InputValue| above 1, Sqrt receives a negative number and gives
             ' NaN.
             If Abs(InputValue) <> 1 Then
-                ReturnValue = PI - Atan(InputValue / Sqrt(1 - InputValue * InputValue))
+                ReturnValue = PI / 2 - Atan(InputValue / Sqrt(1 - InputValue * InputValue))
             Else
-                ReturnValue = PI * Sign(InputValue)
+                ReturnValue = PI / 2 - PI / 2 * Sign(InputValue)
             End If
             Return ReturnValue
         End Function
@@ -69,9 +69,9 @@ Namespace Math
                 blnLocalIF = False
             End If
             If blnLocalIF Then
-                ReturnValue = Atan(InputValue / Sqrt(1 - 1 / (InputValue * InputValue)))
+                ReturnValue = Atan(1 / (InputValue * Sqrt(1 - 1 / (InputValue * InputValue))))
             Else
-                ReturnValue = PI * Sign(InputValue)
+                ReturnValue = PI / 2 * Sign(InputValue)
             End If
             Return ReturnValue
         End Function
@@ -110,7 +110,7 @@ Namespace Math
             If Abs(InputValue) <> 1 Then
                 ReturnValue = Atan(InputValue / Sqrt(1 - InputValue * InputValue))
             Else
-                ReturnValue = PI * Sign(InputValue)
+                ReturnValue = PI / 2 * Sign(InputValue)
             End If
             Return ReturnValue
         End Function
@@ -131,9 +131,8 @@ Namespace Math
         ''' <param name="InputValue">Input value, in radians</param>
         ''' <returns>Angle, in radians</returns>
         Public Shared Function ATanH(ByRef InputValue As Double) As Double
-            ' Multiplying through by InputValue turns this into Log((1 + x) / (1 − x)) / 2 for x ≠
-            ' 0. For 0.5 it is Log(3) / 2, about 0.5493.
-            Return Log((1 / InputValue + 1) / (1 / InputValue - 1)) / 2
+            ' This is Log((1 + x) / (1 − x)) / 2. For 0.5 it is Log(3) / 2, about 0.5493.
+            Return Log((1 + InputValue) / (1 - InputValue)) / 2
         End Function
 
         ''' <summary>
@@ -142,7 +141,7 @@ Namespace Math
         ''' <param name="InputValue">Input value, in radians</param>
         ''' <returns>Angle, in radians</returns>
         Public Shared Function ACtan(ByRef InputValue As Double) As Double
-            Return Atan(InputValue)
+            Return PI / 2 - Atan(InputValue)
         End Function
 
         ''' <summary>
@@ -282,9 +281,9 @@ Namespace Math
                 blnLocalIF = False
             End If
             If blnLocalIF Then
-                ReturnValue = PI - Atan(InputValue / Sqrt(1 - 1 / (InputValue * InputValue)))
+                ReturnValue = PI / 2 - Atan(1 / (InputValue * Sqrt(1 - 1 / (InputValue * InputValue))))
             Else
-                ReturnValue = PI * Sign(InputValue)
+                ReturnValue = PI / 2 - PI / 2 * Sign(InputValue)
             End If
             Return ReturnValue
         End Function
@@ -595,7 +594,7 @@ Namespace Math
             Dim ReturnValue As Double
             Try
                 Dim ExpValue As Double
-                ExpValue = Exp(-InputValue) * (InputValue * InputValue)
+                ExpValue = Exp(-InputValue) * (InputValue ^ InputValue)
                 ExpValue *= Sqrt(2 * PI * InputValue)
                 ReturnValue = ExpValue
             Catch ex As Exception
@@ -699,9 +698,9 @@ Namespace Math
         ''' </summary>
         Public Shared Function HarmonicMean(ByVal ParamArray Numbers() As Long) As Long
             Dim NumberCount As Long = 0
-            Dim cVariant As Long
+            Dim cVariant As Double
             Dim Index As Integer
-            Dim NumericSum As Long = 0
+            Dim NumericSum As Double = 0
             Dim ReturnValue As Long
             For Index = 0 To Numbers.Length - 1
                 cVariant = Numbers(Index)
@@ -917,7 +916,7 @@ Namespace Math
             Dim ReturnValue As Boolean
             Dim Divisor As Long
             Dim Quotient As Long
-            If Not IsEven(Value) Then
+            If Not IsEven(Value) AndAlso Value > 1 Then
                 Divisor = 3
                 Quotient = Value
                 ' Trial division uses the odd divisors 3, 5, 7 and so on. It stops once the
@@ -936,6 +935,8 @@ Namespace Math
                     Quotient = Value / Divisor
                     Divisor += 2
                 Loop
+                ReturnValue = True
+            ElseIf Value = 2 Then
                 ReturnValue = True
             End If
             Return ReturnValue
@@ -964,7 +965,7 @@ Namespace Math
             LCount = 2
             I = 1
             Do While LCount <= TargetCount + 2
-                Do While Primes(I + 1) < Sqrt(Value) And Primes(I + 1) <> 0
+                Do While Primes(I + 1) <= Sqrt(Value) And Primes(I + 1) <> 0
                     I += 1
                 Loop
                 PrimeFlag = True
@@ -1053,7 +1054,8 @@ Namespace Math
             Dim Pk As Double
             Dim N As Integer
             Dim UBExchange As Integer
-            ReDim NodesArray(N - 1)
+            N = NodesArray.Length
+            ReDim Preserve NodesArray(N - 1)
             ReDim InterpolationValues(N - 1)
             ReDim LagrangePoints(N - 1)
             ReDim InterpolationPoints(N - 1)
