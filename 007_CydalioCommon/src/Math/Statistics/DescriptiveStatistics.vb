@@ -357,7 +357,7 @@ Namespace Math.Statistics
 
             Result = 0.0#
             For Ctr = LBound(mvarValuesY) To UBound(mvarValuesY)
-                Result = Result + mvarValuesY(Ctr) * CDbl(mvarMeanAverage ^ Index)
+                Result = Result + CDbl(mvarValuesY(Ctr) ^ Index)
             Next Ctr
 
             Return Result
@@ -1326,8 +1326,8 @@ Namespace Math.Statistics
         Call CalculateStandardMedianError()
         Call CalculateArea68Count()
         Call CalculateArea95Count()
-        Call CalculateFrequencyRanges()
         Call CalculateFrequencyValues()
+        Call CalculateFrequencyRanges()
         Call CalculateLinearRegression()
 
         ' Complete the calculation
@@ -1487,7 +1487,7 @@ Namespace Math.Statistics
         ' CtrLaburu
         CtrLaburu = mvarCount / ((mvarCount - 1) * (mvarCount - 2))
         For Ctr = LBound(mvarValuesY) To UBound(mvarValuesY)
-            Sum = Sum + ((mvarValuesY(Ctr) - mvarMeanAverage) / (mvarStdDev ^ 3))
+            Sum = Sum + ((mvarValuesY(Ctr) - mvarMeanAverage) ^ 3 / (mvarStdDev ^ 3))
         Next Ctr
 
         mvarSkew = CtrLaburu * Sum
@@ -1506,16 +1506,15 @@ Namespace Math.Statistics
         End If
 
         ' Kurtosis
-        CtrLaburu1 = mvarCount / (mvarCount + 1) / (mvarCount - 1) * (mvarCount - 2) * (mvarCount - 3)
-        ' The exponent binds first, then the rest runs left to right. For N = 5 this is 3 * 16 / 3
-        ' * 2 = 32.
-        CtrLaburu2 = 3 * (mvarCount - 1) ^ 2 / (mvarCount - 2) * (mvarCount - 3)
+        CtrLaburu1 = CDbl(mvarCount) * (mvarCount + 1) / (CDbl(mvarCount - 1) * (mvarCount - 2) * (mvarCount - 3))
+        ' The exponent binds first. For N = 5 this is 3 * 16 / (3 * 2) = 8.
+        CtrLaburu2 = 3 * CDbl(mvarCount - 1) ^ 2 / (CDbl(mvarCount - 2) * (mvarCount - 3))
 
         For Ctr = LBound(mvarValuesY) To UBound(mvarValuesY)
             ' When all values are equal the standard deviation is zero and every term is skipped.
             ' The result is then just minus the second factor.
             If mvarStdDev <> 0.0# Then
-                Sum = Sum + ((mvarValuesY(Ctr) - mvarMeanAverage) / (mvarStdDev ^ 4))
+                Sum = Sum + ((mvarValuesY(Ctr) - mvarMeanAverage) ^ 4 / (mvarStdDev ^ 4))
             End If
         Next Ctr
 
@@ -1610,7 +1609,7 @@ Namespace Math.Statistics
 
         ' Ready to source the array with required information.
         ReDim mvarDataRanges(mvarRangeCount - 1, 1)
-        RangeSize = (mvarMaximum - mvarMinimum) / mvarCount
+        RangeSize = (mvarMaximum - mvarMinimum) / mvarRangeCount
         StartRange = mvarMinimum
         StopRange = mvarMinimum + RangeSize
 
@@ -1670,7 +1669,7 @@ Namespace Math.Statistics
             ' Work the loop
             For Ctr1 = LBound(mvarValuesY) To UBound(mvarValuesY)
                 ' Perform the comparison
-                If Ctr2 < mvarRangeCount Then
+                If Ctr2 < mvarRangeCount - 1 Then
                     IsWithinRange = mvarValuesY(Ctr1) >= StartRange And mvarValuesY(Ctr1) <= StopRange
                 Else
                     IsWithinRange = mvarValuesY(Ctr1) >= StartRange And _
@@ -1679,7 +1678,8 @@ Namespace Math.Statistics
 
                 ' Main processing step
                 If IsWithinRange = True Then
-                    IsCounting = Not IsEqual And Not (Ctr2 = CtrLast)
+                    IsEqual = mvarValuesY(Ctr1) = StartRange
+                    IsCounting = Not (IsEqual And Ctr2 > 0)
                     If IsCounting = True Then
                         FrequencyCount = FrequencyCount + 1
                     End If
@@ -1749,14 +1749,6 @@ Namespace Math.Statistics
         ' Fill in the colors with the values available
         For Ctr1 = MyColors.GetLowerBound(0) To MyColors.GetUpperBound(0)
 
-            ' Increment the colors
-            RedStart = RedStart + RedStep
-            ' Each channel steps before it is stored, so the first color is already one step past
-            ' the start. 0 to 255 over 6 colors gives 51, 102, 153, 204, 255, then 306 clamped to
-            ' 255.
-            GreenStart = GreenStart + GreenStep
-            BlueStart = BlueStart + BlueStep
-
             ' Upper limits
             IsOutOfRange = RedStart > 255
             ' Clamping keeps every channel within 0 to 255; outside that range Color.FromArgb
@@ -1781,6 +1773,13 @@ Namespace Math.Statistics
 
             ' FromArgb with three components yields a fully opaque color.
             MyColors(Ctr1) = System.Drawing.Color.FromArgb(RedStart, GreenStart, BlueStart)
+
+            ' Increment the colors
+            RedStart = RedStart + RedStep
+            ' Each channel steps after it is stored, so the first color is the start itself. 0 to
+            ' 255 over 6 colors gives 0, 51, 102, 153, 204, 255.
+            GreenStart = GreenStart + GreenStep
+            BlueStart = BlueStart + BlueStep
 
         Next Ctr1
 
