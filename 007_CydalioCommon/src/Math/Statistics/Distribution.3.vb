@@ -174,7 +174,7 @@ Partial Public Class Distribution
         Dim TermExponent As Double
         Dim Post As Double
         Pre = 1 / (2 * Scale * SpecialFunctions.Gamma(Shape))
-        Term = Abs(((X - Location) / Scale) ^ (Shape - 1))
+        Term = Abs((X - Location) / Scale) ^ (Shape - 1)
         ' The exponent uses the absolute distance from Location, so the decay is the same on both
         ' sides.
         TermExponent = -1 * Abs((X - Location) / Scale)
@@ -186,9 +186,9 @@ Partial Public Class Distribution
         Dim Pre As Double
         Dim TermExponent1 As Double
         Dim Post As Double
-        Pre = Shape / (2 * Scale) * Abs(((X - Location) / Scale) ^ (Shape - 1))
-        ' Abs is applied after the power, so the exponent is never positive.
-        TermExponent1 = -Abs(((X - Location) / Scale) ^ Shape)
+        Pre = Shape / (2 * Scale) * Abs((X - Location) / Scale) ^ (Shape - 1)
+        ' Abs is applied before the power, so the exponent is never positive.
+        TermExponent1 = -(Abs((X - Location) / Scale) ^ Shape)
         Post = Pre * Exp(TermExponent1)
         Return Post
     End Function
@@ -215,10 +215,11 @@ Partial Public Class Distribution
         Dim lambda As Double
         Dim negativeterm As Double
         lambda = 1 / Scale
-        ' This is -(X - Location) / Scale. There is no support check, so X below Location returns
-        ' more than 1 / Scale. Example: at X = Location + Scale the value is Exp(-1) / Scale,
+        ' This is -(X - Location) / Scale. X below Location lies outside the support and
+        ' returns 0. Example: at X = Location + Scale the value is Exp(-1) / Scale,
         ' about 0.3679 / Scale.
         negativeterm = (Location - X) / Scale
+        If X < Location Then Return 0
         Return lambda * Exp(negativeterm)
     End Function
 
