@@ -39,9 +39,9 @@ Namespace Math.Statistics
                     Case Distribution.DistributionTypeEnum.Binomial
                         Dummy = "Binomial"
                     Case Distribution.DistributionTypeEnum.DoubleGamma
-                        Dummy = "aaa"
-                    Case Distribution.DistributionTypeEnum.DoubleWeinbull
                         Dummy = "Double gamma"
+                    Case Distribution.DistributionTypeEnum.DoubleWeinbull
+                        Dummy = "Double Weinbull"
                     Case Distribution.DistributionTypeEnum.Exponential
                         Dummy = "Exponential"
                     Case Distribution.DistributionTypeEnum.ExtremeLB
@@ -57,10 +57,11 @@ Namespace Math.Statistics
                     Case Distribution.DistributionTypeEnum.Gamma
                         Dummy = "Gamma"
                     Case Distribution.DistributionTypeEnum.GeneralizedGamma
+                        Dummy = "Generalized gamma"
                     Case Distribution.DistributionTypeEnum.GeneralizedLogistic
-                        Dummy = "aaa"
+                        Dummy = "Generalized logistic"
                     Case Distribution.DistributionTypeEnum.Geometric
-                        Dummy = "GeneralizedLogistic"
+                        Dummy = "Geometric"
                     Case Distribution.DistributionTypeEnum.Gompertz
                         Dummy = "Gompertz"
                     Case Distribution.DistributionTypeEnum.HalfNormal
@@ -258,7 +259,7 @@ Namespace Math.Statistics
                 ' When the collection is empty the body never runs, so Name is never read and a
                 ' Nothing argument does not throw.
                 For I As Integer = 0 To S.Count - 1
-                    If S(Dist).ToUpper = Name.ToUpper Then
+                    If S(I).ToUpper = Name.ToUpper Then
                         Res = Dist
                         Return Res
                     End If
