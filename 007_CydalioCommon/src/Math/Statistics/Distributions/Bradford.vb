@@ -74,11 +74,11 @@ Namespace Math.Statistics.Distributions
     End Property
 
     ''' <summary>
-    ''' True is returned whatever Shape1 and Shape2 hold.
+    ''' False is returned whatever Shape1 and Shape2 hold.
     ''' </summary>
     Public Overrides ReadOnly Property IsSimmetric As Boolean
       Get
-        Return True
+        Return False
       End Get
     End Property
 
