@@ -13,7 +13,7 @@ Partial Public Class Distribution
         'Cumullative Distribution Function
         'Scale>0, Shape1>0, Shape2>0
 
-        Return System.Math.Pow(1 + System.Math.Pow(((X - Location) / Scale), -Shape1), -Shape2 - 1) 'outputs CDF
+        Return System.Math.Pow(1 + System.Math.Pow(((X - Location) / Scale), -Shape1), -Shape2) 'outputs CDF
     End Function
     <System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> Public Shared Function BinomialCDF(ByVal X As Long, ByVal NumberOfTrials As Double, ByVal TargetSuccesses As Integer) As Double
         'Cumullative Distribution Function

@@ -212,7 +212,7 @@ Public Class Burr
         ' This has the same guard as PDF. Without a positive Scale and shapes, or at any X at or
         ' below Location, the result is NaN.
         If (mvarScale > 0) And (Shape1 > 0) And (Shape2 > 0) And (X > mvarLocation) Then
-            mvarAnswer = Standard.Power(1 + Standard.Power((X - mvarLocation) / mvarScale, -mvarShape1), -mvarShape2 - 1)
+            mvarAnswer = Standard.Power(1 + Standard.Power((X - mvarLocation) / mvarScale, -mvarShape1), -mvarShape2)
         Else
             mvarAnswer = Double.NaN
         End If
@@ -226,7 +226,7 @@ Public Class Burr
         Dim mvarAnswer As Double
 
         If (B > 0) And (C > 0) And (D > 0) And (X > A) Then
-            mvarAnswer = Standard.Power(1 + Standard.Power((X - A) / B, -C), -D - 1)
+            mvarAnswer = Standard.Power(1 + Standard.Power((X - A) / B, -C), -D)
         Else
             mvarAnswer = Double.NaN
         End If
