@@ -43,15 +43,15 @@ Namespace Math.Statistics
                 ' left by the variance block. Keep that first assignment first if the blocks are
                 ' moved.
                 MeanTerms = 2 * DegreesOfFreedom * (1 - DegreesOfFreedom) * (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 4)
-                MeanTerms = MeanTerms + (24 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 4))
+                MeanTerms = MeanTerms - (24 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 4))
                 MeanTerms = MeanTerms + (8 * (2 * DegreesOfFreedom - 1) * (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2))
-                VarianceTerms = DegreesOfFreedom * SpecialFunctions.Gamma(DegreesOfFreedom / 2) - 2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
+                VarianceTerms = DegreesOfFreedom * (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) - 2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)
                 VarianceTerms = (VarianceTerms ^ 2)
                 .Kurtosis = MeanTerms / VarianceTerms
                 ' The skewness block also restarts both scratch variables, so the kurtosis value
                 ' above does not feed into it.
                 MeanTerms = 4 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 3)
-                MeanTerms = MeanTerms + ((SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) * (2 * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) - 3 * DegreesOfFreedom * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2)))
+                MeanTerms = MeanTerms + ((SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2) * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) - 2 * DegreesOfFreedom * SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2)))
                 MeanTerms = Sqrt(2) * MeanTerms
                 VarianceTerms = (2 * (SpecialFunctions.Gamma((DegreesOfFreedom + 1) / 2) ^ 2)) / (SpecialFunctions.Gamma(DegreesOfFreedom / 2) ^ 2)
                 VarianceTerms = DegreesOfFreedom - VarianceTerms

@@ -137,7 +137,7 @@ Namespace Math.Statistics.Distributions
                 Dim mvarD As Double
 
                 mvarTemp = 4 * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 3)
-                mvarTemp += System.Math.Pow(SpecialFunctions.Gamma(mvarShape / 2), 2) * (2 * SpecialFunctions.Gamma((mvarShape + 1) / 2) - 3 * mvarShape * SpecialFunctions.Gamma((mvarShape + 1) / 2))
+                mvarTemp += System.Math.Pow(SpecialFunctions.Gamma(mvarShape / 2), 2) * (SpecialFunctions.Gamma((mvarShape + 1) / 2) - 2 * mvarShape * SpecialFunctions.Gamma((mvarShape + 1) / 2))
                 mvarTemp = System.Math.Sqrt(2) * mvarTemp
                 ' mvarD becomes the variance divided by Scale squared. Scale and Location cancel
                 ' out, so the skewness depends only on Shape.
@@ -153,9 +153,9 @@ Namespace Math.Statistics.Distributions
                 Dim mvarTemp As Double
                 Dim mvarD As Double
                 mvarD = 2 * mvarShape * (1 - mvarShape) * System.Math.Pow(SpecialFunctions.Gamma(mvarShape / 2), 4)
-                mvarD += 24 * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 4)
+                mvarD -= 24 * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 4)
                 mvarD += 8 * (2 * mvarShape - 1) * System.Math.Pow(SpecialFunctions.Gamma(mvarShape / 2), 2) * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 2)
-                mvarTemp = mvarShape * SpecialFunctions.Gamma(mvarShape / 2) - 2 * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 2)
+                mvarTemp = mvarShape * System.Math.Pow(SpecialFunctions.Gamma(mvarShape / 2), 2) - 2 * System.Math.Pow(SpecialFunctions.Gamma((mvarShape + 1) / 2), 2)
                 mvarTemp = System.Math.Pow(mvarTemp, 2)
                 Kurtosis = mvarD / mvarTemp
             End Get
