@@ -159,7 +159,7 @@ Namespace Math.Statistics.Distributions
             ' a value of 0 or less.
             Condition = mvarScale > 0.0 And mvarShape > 0.0
             If Condition Then
-                Error1 = System.Math.Abs(Standard.Power((X - mvarLocation) / mvarScale, mvarShape - 1.0))
+                Error1 = Standard.Power(System.Math.Abs((X - mvarLocation) / mvarScale), mvarShape - 1.0)
                 ' The normalising constant 1 / (2βΓ(α)) splits unit mass between the two mirrored
                 ' halves. For example, β = 2 and α = 1 give 1 / (2·2·1) = 0.25.
                 K = 1.0 / (2.0 * mvarScale * SpecialFunctions.Gamma(mvarShape))
@@ -176,7 +176,7 @@ Namespace Math.Statistics.Distributions
             ' gives NaN.
             Condition = B > 0.0 And C > 0.0
             If Condition Then
-                Error1 = System.Math.Abs(Standard.Power((X - A) / B, C - 1.0))
+                Error1 = Standard.Power(System.Math.Abs((X - A) / B), C - 1.0)
                 K = 1.0 / (2.0 * B * SpecialFunctions.Gamma(C))
                 PDF = Error1 * K * System.Math.Exp(-System.Math.Abs((X - A) / B))
             Else : PDF = Double.NaN
