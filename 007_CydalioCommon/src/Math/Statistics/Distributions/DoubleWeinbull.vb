@@ -138,10 +138,11 @@ Namespace Math.Statistics.Distributions
                   Dim Valid As Boolean
                   Valid = mvarScale > 0 And mvarShape > 0
                   If Valid Then
-                        B = mvarShape / 2 * mvarScale * Abs(Standard.Power((X - mvarLocation) / mvarScale, mvarShape - 1))
-                        ' Negating the Abs result keeps the exponent at or below 0, so Exp(A)
-                        ' stays within (0, 1].
-                        A = -1 * Abs(Standard.Power((X - mvarLocation) / mvarScale, mvarShape))
+                        B = mvarShape / (2 * mvarScale) * Standard.Power(Abs((X - mvarLocation) / mvarScale), mvarShape - 1)
+                        ' Abs is taken before the power, so a fractional Shape gives no NaN left of
+                        ' Location; negating keeps the exponent at or below 0, so Exp(A) stays
+                        ' within (0, 1].
+                        A = -1 * Standard.Power(Abs((X - mvarLocation) / mvarScale), mvarShape)
                         Value = B * Exp(A)
                   Else
                         Value = Double.NaN
@@ -157,8 +158,8 @@ Namespace Math.Statistics.Distributions
                   ' instead of being coerced.
                   Valid = B > 0 And C > 0
                   If Valid Then
-                        Factor = C / 2 * B * Abs(Standard.Power((X - A) / B, C - 1))
-                        T = -1 * Abs(Standard.Power((X - A) / B, C))
+                        Factor = C / (2 * B) * Standard.Power(Abs((X - A) / B), C - 1)
+                        T = -1 * Standard.Power(Abs((X - A) / B), C)
                         Value = Factor * Exp(T)
                   Else
                         Value = Double.NaN
@@ -170,7 +171,7 @@ Namespace Math.Statistics.Distributions
                   Dim Valid As Boolean
                   Valid = mvarScale > 0 And mvarShape > 0
                   If Valid Then
-                        Z = -1 * Abs(Standard.Power((X - mvarLocation) / mvarScale, mvarShape))
+                        Z = -1 * Standard.Power(Abs((X - mvarLocation) / mvarScale), mvarShape)
                         ' Left of Location the tail mass is 0.5·e^Z, and right of it the
                         ' complement is used. When |(X−Location)/Scale|^Shape = 1, a point right
                         ' of Location gives 1 − 0.5·e^−1 ≈ 0.816.
@@ -190,7 +191,7 @@ Namespace Math.Statistics.Distributions
                   Dim Valid As Boolean
                   Valid = B > 0 And C > 0
                   If Valid Then
-                        Z = -1 * Abs(Standard.Power((X - A) / B, C))
+                        Z = -1 * Standard.Power(Abs((X - A) / B), C)
                         ' The branch splits at A in the same way as the instance CDF.
                         Valid = X <= A
                         If Valid Then
