@@ -253,8 +253,11 @@ Public Class Exponential
 
             ' Calculate
             rv = 1 - Exp(t)
+        ElseIf Scale > 0 Then
+            ' Points at or below Location have no probability mass below them.
+            rv = 0
         Else
-            ' Points at or below Location give NaN, as in PDF.
+            ' A non-positive scale gives NaN, as in PDF.
             rv = Double.NaN
         End If
 
@@ -277,6 +280,8 @@ Public Class Exponential
 
             ' Calculate
             rv = 1 - Exp(t)
+        ElseIf B > 0 Then
+            rv = 0
         Else
             rv = Double.NaN
         End If
