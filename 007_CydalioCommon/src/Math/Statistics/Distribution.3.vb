@@ -252,8 +252,10 @@ Partial Public Class Distribution
         ' This is (1 / Scale) * Sqrt(2 / PI), since division applies left to right before the
         ' product.
         Pre = 1 / Scale * Sqrt(2 / PI)
-        ' The result is even in X: Cosh is even and X is squared, so negating X leaves the value
-        ' unchanged. It equals the sum of two normal densities centred at +Location and -Location.
+        ' The formula is even in X: Cosh is even and X is squared. It equals the sum of two normal
+        ' densities centred at +Location and -Location, so the folded half is included and a
+        ' negative X, outside the support, returns 0.
+        If X < 0 Then Return 0
         TermExponent = -0.5 * ((X ^ 2 + Location ^ 2) / Scale ^ 2)
         Post = Pre * Cosh(Location * X / Scale ^ 2) * Exp(TermExponent)
         Return Post

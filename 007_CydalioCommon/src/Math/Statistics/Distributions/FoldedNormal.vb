@@ -123,6 +123,7 @@ Public Class FoldedNormal
     Public Overrides Function PDF(ByVal X As Double) As Double
         Dim sum, coeff, result As Double
 
+        If X < 0 Then Return 0
         'Calculate sum
         sum = (X ^ 2 + mvarLocation ^ 2) / mvarScale ^ 2
         ' The -0.5 turns the ratio into the exponent -(X² + location²) / (2 * scale²).
@@ -132,8 +133,9 @@ Public Class FoldedNormal
         ' normalising factor of the density.
         coeff = 1 / (mvarScale) * System.Math.Sqrt(2 / System.Math.PI)
 
-        ' Cosh and X ^ 2 are both even in X, so the result is the same for X and -X. Example with
-        ' location 0, scale 1, X 0: Sqrt(2 / Pi) * 1 * 1, about 0.798.
+        ' Cosh and X ^ 2 are both even in X, so the mirrored half is included; negative X
+        ' returned 0 above. Example with location 0, scale 1, X 0: Sqrt(2 / Pi) * 1 * 1, about
+        ' 0.798.
         coeff = coeff * System.Math.Cosh((mvarLocation * X) / (mvarScale ^ 2))
 
         result = coeff * System.Math.Exp(sum)
@@ -146,6 +148,7 @@ Public Class FoldedNormal
     Overloads Function PDF(ByVal X As Double, ByVal A As Double, ByVal B As Double) As Double
         Dim sum, coeff, result As Double
 
+        If X < 0 Then Return 0
         'Calculate sum
         sum = (X ^ 2 + A ^ 2) / B ^ 2
         sum = -0.5 * sum
@@ -162,6 +165,7 @@ Public Class FoldedNormal
         Dim result, step2 As Double
         ' At X = 0 both arguments are equal, so the result is always 0. With location 0, scale 1,
         ' X 1 it is StdNormalCDF(1) - StdNormalCDF(-1).
+        If X < 0 Then Return 0
         step2 = SpecialFunctions.StdNormalCDF((-X - mvarLocation) / mvarScale)
 
         result = SpecialFunctions.StdNormalCDF((X - mvarLocation) / mvarScale)
@@ -175,6 +179,7 @@ Public Class FoldedNormal
     ''' </summary>
     Overloads Function CDF(ByVal X As Double, ByVal A As Double, ByVal B As Double) As Double
         Dim result, step2 As Double
+        If X < 0 Then Return 0
         step2 = SpecialFunctions.StdNormalCDF((-X - A) / B)
 
         result = SpecialFunctions.StdNormalCDF((X - A) / B)
