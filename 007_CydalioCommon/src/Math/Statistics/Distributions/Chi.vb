@@ -221,9 +221,9 @@ Namespace Math.Statistics.Distributions
                     mvarTemp = -0.5 * Standard.Power((X - A) / B, 2)
                     mvarResult = mvarPow / mvarD * System.Math.Exp(mvarTemp)
                 Else
-                    ' For C above 100 the value comes from a Normal built with A as its first
-                    ' argument and B as its second. C is not used in this branch.
-                    mvarX2 = New Normal(A, B)
+                    ' For C above 100 the value comes from the normal approximation with the chi
+                    ' mean A + B * Sqrt(C - 1/2) and deviation B / Sqrt(2).
+                    mvarX2 = New Normal(A + B * System.Math.Sqrt(C - 0.5), B / System.Math.Sqrt(2))
                     mvarResult = mvarX2.PDF(X)
                     mvarX2 = Nothing
                 End If
@@ -270,7 +270,8 @@ Namespace Math.Statistics.Distributions
                     'Calculates CDF
                     mvarTemp = SpecialFunctions.GammaIncomplete(C / 2, 0.5 * Standard.Power((X - A) / B, 2))
                 Else
-                    mvarX2 = New Normal(A, B)
+                    ' The same normal approximation as in the density overload.
+                    mvarX2 = New Normal(A + B * System.Math.Sqrt(C - 0.5), B / System.Math.Sqrt(2))
                     mvarTemp = mvarX2.CDF(X)
                     mvarX2 = Nothing
                 End If

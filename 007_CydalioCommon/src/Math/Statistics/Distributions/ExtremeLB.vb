@@ -169,8 +169,9 @@ Namespace Math.Statistics.Distributions
 
         ''' <summary>
         ''' This overload uses A, B and C directly and ignores the fields, so no setter limits
-        ''' apply. For C above 100 it returns a Normal density built from A and B, where the
-        ''' instance version returns NaN.
+        ''' apply. For C above 100 it returns the normal approximation with mean
+        ''' A + B * Gamma(1 - 1/C) and deviation B * Pi / (Sqrt(6) * C), where the instance version
+        ''' returns NaN.
         ''' </summary>
         Public Overloads Function PDF(ByVal X As Double, ByVal A As Double, ByVal B As Double, ByVal C As Double) As Double
             Dim ExpPart As Double
@@ -183,7 +184,7 @@ Namespace Math.Statistics.Distributions
                     ExpPart = Standard.Power((X - A) / B, -C)
                     PDF = BasePart * System.Math.Exp(-ExpPart)
                 Else
-                    N = New Normal(A, B)
+                    N = New Normal(A + B * SpecialFunctions.Gamma(1 - 1 / C), B * System.Math.PI / (System.Math.Sqrt(6) * C))
                     PDF = N.PDF(X)
                     N = Nothing
                 End If
@@ -216,7 +217,7 @@ Namespace Math.Statistics.Distributions
 
         ''' <summary>
         ''' This overload uses A, B and C directly with no setter limits. For C above 100 it returns
-        ''' the cumulative probability of a Normal built from A and B.
+        ''' the cumulative probability of the same normal approximation as the density overload.
         ''' </summary>
         Public Overloads Function CDF(ByVal X As Double, ByVal A As Double, ByVal B As Double, ByVal C As Double) As Double
             Dim ExpPart As Double
@@ -228,7 +229,7 @@ Namespace Math.Statistics.Distributions
                     ExpPart = Standard.Power((X - A) / B, -C)
                     TmpVar = System.Math.Exp(-ExpPart)
                 Else
-                    N = New Normal(A, B)
+                    N = New Normal(A + B * SpecialFunctions.Gamma(1 - 1 / C), B * System.Math.PI / (System.Math.Sqrt(6) * C))
                     TmpVar = N.CDF(X)
                     N = Nothing
                 End If

@@ -226,9 +226,9 @@ Namespace Math.Statistics.Distributions
                     x1 = (A - X) / B
                     PDx = PowX / Invariant * System.Math.Exp(x1)
                 Else
-                    ' Above shape 100 this overload returns the Normal(A, B) density instead of
-                    ' NaN.
-                    Dim norm As New Normal(A, B)
+                    ' Above shape 100 this overload returns the normal approximation with the gamma
+                    ' mean and deviation instead of NaN.
+                    Dim norm As New Normal(A + B * C, B * System.Math.Sqrt(C))
                     PDx = norm.PDF(X)
                     norm = Nothing
                 End If
@@ -269,9 +269,9 @@ Namespace Math.Statistics.Distributions
                 If C <= 100 Then
                     CDx = SpecialFunctions.GammaIncomplete((X - A) / B, C)
                 Else
-                    ' Above shape 100 this overload returns the Normal(A, B) probability instead
-                    ' of NaN.
-                    Dim n As New Normal(A, B)
+                    ' Above shape 100 this overload returns the normal approximation with the gamma
+                    ' mean and deviation instead of NaN.
+                    Dim n As New Normal(A + B * C, B * System.Math.Sqrt(C))
                     CDx = n.CDF(X)
                     n = Nothing
                 End If
