@@ -6,11 +6,12 @@ Partial Public Class Distribution
 #Region "Probability Density Function"
 
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function GeneralizedGammaPDF(X As Double, Location As Double, Scale As Double, Shape As Double) As Double
-        Dim scaleFunction As Double, left As Double, expression As Double, constant As Double, positiveShape As Boolean
-        ' A Shape of zero or below returns 0 without evaluating GammaFunc or the powers.
-        positiveShape = Shape > 0
-        If positiveShape Then
-            expression = Location * Shape
+        Dim scaleFunction As Double, left As Double, expression As Double, constant As Double, nonZeroShape As Boolean
+        ' A Shape of zero, or X outside the support (Location * X below 0), returns 0 without
+        ' evaluating GammaFunc or the powers; a negative Shape uses its absolute value in the factor.
+        nonZeroShape = Shape <> 0
+        If nonZeroShape AndAlso Location * X >= 0 Then
+            expression = Location * System.Math.Abs(Shape)
             expression *= System.Math.Pow(X * Location, Scale * Shape - 1)
             scaleFunction = SpecialFunctions.Gamma(Scale)
             left = -System.Math.Pow(Location * X, Shape)

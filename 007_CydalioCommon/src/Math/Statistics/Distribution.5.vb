@@ -124,12 +124,13 @@ Partial Public Class Distribution
         Dim Position As Boolean
 
         ' The sign of Shape picks the branch. A positive Shape uses Gamma directly and a negative
-        ' one uses its complement. Exactly 0 returns 0 without calling Gamma.
+        ' one uses its complement. Exactly 0, or a negative Location*X (below the support), returns
+        ' 0 without calling Gamma.
         Position = Shape > 0
-        If Position Then
-            ' If Location*X is negative and Shape is not a whole number, ^ yields NaN, and that
-            ' NaN is returned as is. Scale goes in as the second Gamma argument, the slot GammaCDF
-            ' fills with Shape.
+        If Location * X < 0 Then
+            I = 0
+        ElseIf Position Then
+            ' Scale goes in as the second Gamma argument, the slot GammaCDF fills with Shape.
             I = SpecialFunctions.GammaIncomplete(Scale, (Location * X) ^ Shape)
         Else
             Position = Shape < 0

@@ -119,12 +119,12 @@ Namespace Math.Statistics.Distributions
             Dim Temp As Double
             Dim Result As Double
 
-            ' A Shape of zero or below gives a density of 0 here, although CDF still handles a
-            ' negative Shape.
-            sign = Shape > 0
+            ' A Shape of zero gives a density of 0 here; a negative Shape uses its absolute value
+            ' in the factor, matching CDF.
+            sign = Shape <> 0
 
-            If sign Then
-                DoubleNorm = Location * Shape
+            If sign AndAlso Location * X >= 0 Then
+                DoubleNorm = Location * System.Math.Abs(Shape)
 
                 ' A negative Location*X raised to a non-integer power gives NaN.
                 Norm = Location * X
@@ -161,10 +161,10 @@ Namespace Math.Statistics.Distributions
             Dim Temp As Double
             Dim Result As Double
 
-            sign = C > 0
+            sign = C <> 0
 
-            If sign Then
-                DoubleNorm = A * C
+            If sign AndAlso A * X >= 0 Then
+                DoubleNorm = A * System.Math.Abs(C)
 
                 Norm = A * X
 
@@ -192,7 +192,9 @@ Namespace Math.Statistics.Distributions
             Dim Result As Double
 
             sign = Shape > 0
-            If sign Then
+            If Location * X < 0 Then
+                Temp = 0
+            ElseIf sign Then
                 Temp = SpecialFunctions.GammaIncomplete((Location * X) ^ Shape, Scale)
             Else
                 ' A negative power reverses the order of Location*X values, so the complement is
@@ -220,7 +222,9 @@ Namespace Math.Statistics.Distributions
             Dim Result As Double
 
             sign = C > 0
-            If sign Then
+            If A * X < 0 Then
+                Temp = 0
+            ElseIf sign Then
                 Temp = SpecialFunctions.GammaIncomplete((A * X) ^ C, B)
             Else
                 sign = C < 0
