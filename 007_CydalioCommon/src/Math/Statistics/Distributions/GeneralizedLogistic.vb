@@ -149,8 +149,13 @@ Namespace Math.Statistics.Distributions
 
             If sign Then
                 ' At X=Location with Scale=1 and Shape=1 the density is 1/2^2 = 0.25.
-                y = (Shape / Scale) * System.Math.Exp((Location - X) / Scale)
-                a = 1 + System.Math.Exp((Location - X) / Scale)
+                If (Location - X) / Scale > 0 Then
+                    y = (Shape / Scale) * System.Math.Exp(-Shape * (Location - X) / Scale)
+                    a = 1 + System.Math.Exp((X - Location) / Scale)
+                Else
+                    y = (Shape / Scale) * System.Math.Exp((Location - X) / Scale)
+                    a = 1 + System.Math.Exp((Location - X) / Scale)
+                End If
                 a = a ^ (Shape + 1)
                 Result = y / a
             Else
@@ -174,8 +179,13 @@ Namespace Math.Statistics.Distributions
             sign = B > 0 And C > 0
 
             If sign Then
-                y = (C / B) * System.Math.Exp((A - X) / B)
-                c1 = 1 + System.Math.Exp((A - X) / B)
+                If (A - X) / B > 0 Then
+                    y = (C / B) * System.Math.Exp(-C * (A - X) / B)
+                    c1 = 1 + System.Math.Exp((X - A) / B)
+                Else
+                    y = (C / B) * System.Math.Exp((A - X) / B)
+                    c1 = 1 + System.Math.Exp((A - X) / B)
+                End If
                 c1 = c1 ^ (C + 1)
                 Result = y / c1
             Else
