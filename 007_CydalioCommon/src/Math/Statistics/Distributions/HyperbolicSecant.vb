@@ -90,7 +90,7 @@ Public Class  HyperbolicSecant
 
 	Public Overrides ReadOnly Property Variance As Double
 		Get
-			Return System.Math.PI * mvarScale ^ 2 / 4
+			Return System.Math.PI ^ 2 * mvarScale ^ 2 / 4
 		End Get
 	End Property
 
