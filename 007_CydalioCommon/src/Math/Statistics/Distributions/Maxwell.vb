@@ -152,7 +152,7 @@ Namespace Math.Statistics.Distributions
         Public Overloads Function PDF(ByVal X As Double, ByVal A As Double) As Double
             'Shape = 3
             'Location = 0
-            PDF = mvarChi.PDF(X, 0, Scale, 3)
+            PDF = mvarChi.PDF(X, 0, A, 3)
         End Function
 
         Public Overrides Function CDF(ByVal X As Double) As Double
