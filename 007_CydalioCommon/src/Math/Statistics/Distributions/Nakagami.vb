@@ -205,9 +205,9 @@ Namespace Math.Statistics.Distributions
                 CommonTerm1 = -C * (((X - A) / B) ^ 2)
                 Res = CommonTerm3 / CommonTerm2 * Exp(CommonTerm1)
             Else
-                ' Past the cutoff, the density comes from a Normal built from A and B, and C no
-                ' longer affects the result.
-                N = New Normal(A, B)
+                ' Past the cutoff, the density comes from a Normal centered at A + B with deviation
+                ' B / (2 * Sqrt(C)).
+                N = New Normal(A + B, B / (2 * Sqrt(C)))
                 Res = N.PDF(X)
                 N = Nothing
             End If
@@ -246,9 +246,9 @@ Namespace Math.Statistics.Distributions
             If C <= 100 Then
                 Res = SpecialFunctions.GammaIncomplete(C * (((X - A) / B) ^ 2), C)
             Else
-                ' As in the density overload, C above 100 is ignored and the Normal built from A
-                ' and B supplies the probability.
-                N = New Normal(A, B)
+                ' As in the density overload, for C above 100 the Normal centered at A + B with
+                ' deviation B / (2 * Sqrt(C)) supplies the probability.
+                N = New Normal(A + B, B / (2 * Sqrt(C)))
                 Res = N.CDF(X)
                 N = Nothing
             End If
