@@ -77,8 +77,9 @@ Step2:          Return cc
 
         Public Overrides ReadOnly Property Mean() As Double
             Get
-                ' The mean is finite only for Scale > 1, and Scale 1 divides by zero. Location 2
+                ' The mean is finite only for Scale > 1, and is infinite otherwise. Location 2
                 ' with Scale 3 gives 3.
+                If mvarScale <= 1 Then Return Double.PositiveInfinity
                 Return (mvarLocation * mvarScale / (mvarScale - 1))
             End Get
         End Property
@@ -100,8 +101,8 @@ Step2:          Return cc
 
         Public Overrides ReadOnly Property Variance() As Double
             Get
-                ' The variance is finite only for Scale > 2, and Scale 1 or 2 makes the divisor
-                ' zero.
+                ' The variance is finite only for Scale > 2, and is infinite otherwise.
+                If mvarScale <= 2 Then Return Double.PositiveInfinity
                 Return (((mvarLocation ^ 2) * mvarScale) / ((mvarScale - 2) * (mvarScale - 1) ^ 2))
             End Get
         End Property
@@ -166,7 +167,7 @@ Step4:          Return n3
             Dim N(8) As Double
             Dim pp As Boolean
 
-' X below Location, or a Location left at 0, gives NaN rather than 0.
+' A Location left at 0 gives NaN, and X below Location gives 0.
 Step1:      pp = ((mvarScale > 0) And (mvarLocation > 0) And (mvarLocation <= X))
 
 Step2:      If pp Then
@@ -177,6 +178,8 @@ Step2:      If pp Then
 Step3:          N(4) = 1 / Standard.Power(X, mvarScale + 1)
 
 Step6:          N(1) = N(3) * N(4)
+            ElseIf (mvarScale > 0) And (mvarLocation > 0) And (X < mvarLocation) Then
+                N(1) = 0
             Else
                 N(1) = Double.NaN
             End If
@@ -198,6 +201,8 @@ Step2:      If pp Then
 Step3:          N(4) = 1 / Standard.Power(X, B + 1)
 
 Step6:          N(1) = N(3) * N(4)
+            ElseIf (B > 0) And (A > 0) And (X < A) Then
+                N(1) = 0
             Else
                 N(1) = Double.NaN
             End If
@@ -213,6 +218,8 @@ Step1:      pp = ((mvarScale > 0) And (mvarLocation > 0) And (mvarLocation <= X)
 Step2:      If pp Then
 ' Location 2, Scale 3 and X = 4 give 1 - 0.125 = 0.875. X = Location gives 0.
 Step3:          N(2) = 1 - (mvarLocation / X) ^ mvarScale
+            ElseIf (mvarScale > 0) And (mvarLocation > 0) And (X < mvarLocation) Then
+                N(2) = 0
             Else
                 N(2) = Double.NaN
             End If
@@ -228,6 +235,8 @@ Step1:      pp = ((B > 0) And (A > 0) And (A <= X))
 
             If pp Then
 Step2:          N(2) = 1 - (A / X) ^ B
+            ElseIf (B > 0) And (A > 0) And (X < A) Then
+                N(2) = 0
             Else
                 N(2) = Double.NaN
             End If
