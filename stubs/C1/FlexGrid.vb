@@ -202,7 +202,8 @@ Namespace C1.Win.C1FlexGrid
         DataType = 65536
         DataMap = 131072
         TextDirection = 262144
-        All = 524287
+        BackgroundImage = 524288
+        All = 1048575
     End Enum
 
     Public Enum SubtotalPositionEnum
@@ -321,6 +322,16 @@ Namespace C1.Win.C1FlexGrid
             If mParent IsNot Nothing Then Return mParent.GetValue(key, fallback)
             Return fallback
         End Function
+
+        Public ReadOnly Property DefinedElements As StyleElementFlags
+            Get
+                Dim flags As StyleElementFlags = StyleElementFlags.None
+                For Each key As String In mValues.Keys
+                    If [Enum].IsDefined(GetType(StyleElementFlags), key.Split("."c)(0)) Then flags = flags Or CType([Enum].Parse(GetType(StyleElementFlags), key.Split("."c)(0)), StyleElementFlags)
+                Next
+                Return flags
+            End Get
+        End Property
 
         Friend Sub SetValue(key As String, value As Object)
             mValues(key) = value
