@@ -26,13 +26,13 @@ Partial Public Class CPTabControl
         Dim BrushBackArea As SolidBrush
         Dim penDark, penBackDark, penBackDarkDark, penBackLight As Pen
 
+        If mvarTabPages Is Nothing Then Exit Sub
+        If mvarTabPages.Count <= 0 Then Exit Sub
+
         penBackDark = New Pen(mvarBackDark)
         penBackDarkDark = New Pen(mvarBackDarkDark)
         penBackLight = New Pen(mvarBackLightLight)
         penDark = New Pen(Me.BackColor)
-
-        If mvarTabPages Is Nothing Then Exit Sub
-        If mvarTabPages.Count <= 0 Then Exit Sub
 
         For Each mypage In mvarTabPages
             rect = mypage.TabRect
@@ -66,6 +66,7 @@ Partial Public Class CPTabControl
                     ' The separator sits only on the right edge of unselected tabs. It runs from
                     ' Top + 2 down to just above the PagesGapBottom gap.
                     g.DrawLine(penBrush, rect.Right, rect.Top + 2, rect.Right, rect.Bottom - GetPositioninInt(PositionIndex.PagesGapBottom) - 1)
+                    penBrush.Dispose()
                 End If
             End If
 
@@ -77,6 +78,10 @@ Partial Public Class CPTabControl
             DrawTabPicture(rect, mypage, g, xMax, xDraw)
             DrawTabText(rect, mypage, g, xMax, xDraw)
         Next
+        penBackDark.Dispose()
+        penBackDarkDark.Dispose()
+        penBackLight.Dispose()
+        penDark.Dispose()
 
     End Sub
 
