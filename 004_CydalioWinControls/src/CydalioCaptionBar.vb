@@ -160,9 +160,9 @@ End Property
             Return mvarImage
         End Get
         Set(ByVal Value As Image)
-            ' The image is stored as given, without Invalidate unlike the other setters, so a new
-            ' image shows at the next paint.
+            ' The image is stored as given and the control repaints, so a new image shows at once.
             mvarImage = Value
+            Invalidate()
         End Set
     End Property
 
@@ -541,6 +541,7 @@ End Property
         g2.Dispose()
         g.DrawImage(bitmap, bounds, 0, 0, bounds.Width, bounds.Height, GraphicsUnit.Pixel, ia)
         bitmap.Dispose()
+        ia.Dispose()
     End Sub
     ''' <summary>
     ''' Holds the ten colours for the ribbon fills. Color is a value type, so there are no GDI
