@@ -30,4 +30,24 @@ Public Class MdxEditorTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MarkSelectsTheRangeItReturns()
+        Using MyEditor As New MdxEditor()
+            MyEditor.MdxCommand = "SELECT {[Measures].[Sales Amount]} ON 0 FROM [Sales]"
+
+            MyEditor.Mark(7, 27)
+            Assert.Equal("{[Measures].[Sales Amount]}", MyEditor.SelectedText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ACaretAfterTheFirstLetterIsNotAtLineStart()
+        Using MyEditor As New MdxEditor()
+            MyEditor.MdxCommand = "SELECT"
+
+            MyEditor.ActiveTextAreaControl.Caret.Offset = 1
+            Assert.False(MyEditor.IsLineStart)
+        End Using
+    End Sub
+
 End Class
