@@ -125,6 +125,38 @@ Public Class ReportSheetTests
         Directory.Delete(MyDirectory, True)
     End Sub
 
+    ' A report panel's server and path are saved into its report file and read back, also where
+    ' the file holds them as empty elements.
+    <Fact>
+    Public Sub AReportPanelsServerAndPathSavedIntoEmptyNodesAreReadBack()
+        Dim MyDirectory As String = Path.Combine(Path.GetTempPath(), "ReportSave" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(MyDirectory)
+        Try
+            Dim MySolution As New Solution(New SolutionClient(), MyDirectory)
+            SolutionFile.CreateInstance(New SolutionFolder(MySolution, Nothing, MyDirectory), Path.Combine(MyDirectory, "Sales.Cydalio"))
+            Dim MyFile As SolutionFile = New SolutionFolder(MySolution, Nothing, MyDirectory).SolutionFiles.Single()
+            Dim MyGroup As New ReportGroupType("Top")
+            MyGroup.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.ReportViewer, Nothing, "Orders"))
+            Dim MySheetType As New ReportSheetType("Overview", Nothing)
+            MySheetType.ReportGroupTypes.Add(MyGroup)
+            Dim MyTypes As New ReportSheetTypes
+            MyTypes.Add(MySheetType)
+            MyFile.ReCreateDocument(MyTypes, MyFile.LinkedParameters, String.Empty, False)
+            MyFile = New SolutionFolder(MySolution, Nothing, MyDirectory).SolutionFiles.Single()
+            ' The file holds the server and path as empty elements.
+            Dim MyViewer As ReportViewer = CType(MyFile.ReportSheets.First().ReportGroups.First().ReportPanels.First().Tag, ReportViewer)
+            MyViewer.ServerUrlNode.RemoveAll()
+            MyViewer.PathNode.RemoveAll()
+            Cydalio.Win.OLAP.Source.ReportViewerSource.CreateInstance("http://localhost/ReportServer", "/Sales/Overview").SaveQuery(MyViewer)
+
+            MyFile = New SolutionFolder(MySolution, Nothing, MyDirectory).SolutionFiles.Single()
+            MyViewer = CType(MyFile.ReportSheets.First().ReportGroups.First().ReportPanels.First().Tag, ReportViewer)
+            Assert.Equal({"http://localhost/ReportServer", "/Sales/Overview"}, {MyViewer.ServerUrl, MyViewer.Path})
+        Finally
+            Directory.Delete(MyDirectory, True)
+        End Try
+    End Sub
+
     Private Shared Function NewGroup(ByVal MyName As String, ParamArray MyPanels As String()) As ReportGroupType
         Dim MyGroup As New ReportGroupType(MyName)
         For Each MyPanel In MyPanels
