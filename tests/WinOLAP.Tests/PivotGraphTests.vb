@@ -26,4 +26,23 @@ Public Class PivotGraphTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheValueAxisOfAGraphOfNegativeValuesReachesUpToZero()
+        Using MySample As New SamplePivotTable("WITH MEMBER [Measures].[Loss] AS -[Measures].[Sales Amount] SELECT {[Measures].[Loss]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]")
+            Dim MyMeasure As New PivotMeasure()
+            MyMeasure.Name = "Loss"
+            Dim MyMeasures As New PivotMeasures()
+            MyMeasures.Add(MyMeasure)
+
+            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = MySample.Table.GetPivotGraph(Nothing, MyMeasures, New PivotMeasures())
+            MyGraph.ExecuteQuery()
+            MyGraph.Graph2dType = Cydalio.Common.Graph.Graph2dType.LineClustered
+
+            ' Every value is below zero (-53959 and -41212): the axis the type sets runs from below the lowest to zero.
+            Assert.Equal(-41212.0, CDbl(MyGraph.ChartGroups(0).ChartData.SeriesList(1).Y(0)))
+            Assert.Equal(0.0, MyGraph.AxisY.Max)
+            Assert.True(MyGraph.AxisY.Min <= -53959.0)
+        End Using
+    End Sub
+
 End Class
