@@ -53,7 +53,7 @@ Public Class ConditionalMenusTests
         Assert.Equal(FormatNumber(100 * MyAmounts.Max() / MyAmounts.Sum(), 2) & "%", CStr(mvarWindow.ConditionalExplorer.ExceptionSource(2, 4)))
     End Sub
 
-    ''' <summary>Format > "..." opens the format dialog of the selected cell's measure: Cancel changes nothing, OK shows its cells in the format built (Number, 0 decimals, separator).</summary>
+    ''' <summary>Format > "..." opens the format dialog of the selected cell's measure: Cancel changes nothing, OK shows its cells in the format built (Number, 0 decimals, separator; Scientific, 2 decimals).</summary>
     <Fact>
     Public Sub MoreFormatsShowsTheMeasureInTheFormatItsDialogBuilds()
         Dim MySource As DataSource = SampleSource()
@@ -73,6 +73,14 @@ Public Class ConditionalMenusTests
                                       End Sub, AddressOf MyMore.PerformClick)
             Assert.Equal(If(MyButton = "ButtonOK", {"92,100", "1,821", "1,250"}, {"92,100.00", "1,821.00", "1,250.00"}), Enumerable.Range(MyTable.Rows.Fixed, 3).Select(Function(r) CStr(MyTable(r, MyTable.Cols.Fixed))).ToArray())
         Next
+        DAXEditorTests.WhileShown(Function(f) f.GetType().Name = "FormFormat" AndAlso f.Text = "Format (Sales Amount)",
+                                  Sub(f)
+                                      Dim MyItems As List(Of C1.Win.C1InputPanel.InputComponent) = FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(f).Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().ToList()
+                                      CType(MyItems.Single(Function(i) i.Name = "cboFormatTypes"), C1.Win.C1InputPanel.InputComboBox).SelectedIndex = 6
+                                      CType(MyItems.Single(Function(i) i.Name = "NUDDecimals"), C1.Win.C1InputPanel.InputNumericBox).Value = 2
+                                      FindAll(Of C1StatusBar)(f).Single().RightPaneItems.OfType(Of RibbonButton)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                  End Sub, AddressOf MyMore.PerformClick)
+        Assert.Equal({"9.21E+04", "1.82E+03", "1.25E+03"}, Enumerable.Range(MyTable.Rows.Fixed, 3).Select(Function(r) CStr(MyTable(r, MyTable.Cols.Fixed))).ToArray())
         Assert.True(WindowRibbon.Item(Of RibbonButton)(mvarWindow, "RBFormatRemove").Enabled)
     End Sub
 
