@@ -34,4 +34,23 @@ Public Class DistributionTests
         Assert.Equal(9, Stats.Max, 9)
     End Sub
 
+    <Fact>
+    Public Sub DescriptiveStatisticsGiveTheSkewAndKurtosisOfASkewedSeries()
+        Dim Stats As New DescriptiveStatistics
+        Stats.SetData(New Object(,) {{2, 4}, {4, 4}, {5, 5}, {7, 9}}, False)
+        ' The sample skewness and excess kurtosis, as a spreadsheet's SKEW and KURT give them.
+        Assert.Equal(0.818488, Stats.Skew, 5)
+        Assert.Equal(0.940625, Stats.Kurtosis, 5)
+    End Sub
+
+    <Fact>
+    Public Sub EachValueIsCountedInOneFrequencyRange()
+        Dim Stats As New DescriptiveStatistics
+        Stats.SetData(New Object(,) {{2, 4}, {4, 4}, {5, 5}, {7, 9}}, False)
+        ' Eight values give eight ranges of width 7 / 8 from 2 to 9.
+        Dim Info As Frequency = Stats.FrequencyInfo
+        Assert.Equal(8, Info.DataRanges.GetLength(0))
+        Assert.Equal(New Integer() {1, 0, 3, 2, 0, 1, 0, 1}, Info.FrequencyValuesNatural)
+    End Sub
+
 End Class
