@@ -53,4 +53,9 @@ Public Class DistributionTests
         Assert.Equal(New Integer() {1, 0, 3, 2, 0, 1, 0, 1}, Info.FrequencyValuesNatural)
     End Sub
 
+    <Fact>
+    Public Sub NormalCdfReachesOneFarInTheUpperTail()
+        Assert.Equal(1.0, New Normal(0, 1).CDF(20), 9)
+    End Sub
+
 End Class
