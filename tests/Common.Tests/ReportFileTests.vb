@@ -67,4 +67,22 @@ Public Class ReportFileTests
         Assert.Equal(3, Copy(3).Index)
     End Sub
 
+    <Fact>
+    Public Sub GraphStylesKeepTheirFontWhenLoadedUnderAnotherCulture()
+        Dim Culture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("de-DE")
+            Dim Style As New PivotGraphStyle(Nothing)
+            Style.Font = New Font("Tahoma", 8.25F, FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
+            Dim Saved As String = Style.BuildString()
+            System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+            Dim Loaded As New PivotGraphStyle(Nothing)
+            Loaded.ParseString(Saved)
+            Assert.Equal(8.25F, Loaded.Font.Size)
+            Assert.Equal(FontStyle.Bold Or FontStyle.Italic, Loaded.Font.Style)
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+    End Sub
+
 End Class
