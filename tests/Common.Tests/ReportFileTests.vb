@@ -85,4 +85,17 @@ Public Class ReportFileTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Graph3DTitlesKeepCaptionsWithSemicolonsAndKeyWords()
+        Dim Title As New PivotGraph3DTitle(Nothing)
+        Title.Text = "Sales; Compass: North"
+        Title.Compass = 4
+        Title.Visible = True
+        Dim Loaded As New PivotGraph3DTitle(Nothing)
+        Loaded.ParseString(Title.BuildString())
+        Assert.Equal("Sales; Compass: North", Loaded.Text)
+        Assert.Equal(4, Loaded.Compass)
+        Assert.True(Loaded.Visible)
+    End Sub
+
 End Class
