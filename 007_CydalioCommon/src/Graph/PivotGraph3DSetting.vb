@@ -148,9 +148,7 @@ Namespace Graph
                     Dim childString As String
 
                     ' Children that are not elements, such as comments or text, are skipped.
-                    For Each childXmlNode As System.Xml.XmlNode In mvarItemRoot.ChildNodes
-                        childNode = TryCast(childXmlNode, System.Xml.XmlElement)
-                        If childNode Is Nothing Then Continue For
+                    For Each childNode In mvarItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)()
                         childString = childNode.Name
 
                         ' Names are matched case-sensitively, and unknown names are ignored. If

@@ -58,9 +58,7 @@ Namespace Graph
 
                 If mvarItemRoot.ChildNodes.Count > 0 Then
                     ' Children that are not elements, such as comments or text, are skipped.
-                    For Each objItemRootNode As System.Xml.XmlNode In mvarItemRoot.ChildNodes
-                        objItemRootElement = TryCast(objItemRootNode, System.Xml.XmlElement)
-                        If objItemRootElement Is Nothing Then Continue For
+                    For Each objItemRootElement In mvarItemRoot.ChildNodes.OfType(Of System.Xml.XmlElement)()
                         strItemPrevName = objItemRootElement.Name
                         ' A repeated child name replaces the earlier instance, so the last one
                         ' wins.

@@ -102,9 +102,7 @@ Public Class PivotGraphSetting
             If mvarItemRoot.ChildNodes.Count > 0 Then
                 ' Children that are not elements, such as comments or text, are skipped. When two
                 ' children share a name, the later one wins.
-                For Each myNode As Xml.XmlNode In mvarItemRoot.ChildNodes
-                    myElement = TryCast(myNode, Xml.XmlElement)
-                    If myElement Is Nothing Then Continue For
+                For Each myElement In mvarItemRoot.ChildNodes.OfType(Of Xml.XmlElement)()
                     MyName = myElement.Name
                     If (MyName = GetType(PivotGraphChart).Name) Then
                         mvarPivotGraphChart = New PivotGraphChart(Me, myElement)
