@@ -350,27 +350,12 @@ Namespace Math.Statistics
 
 			If Double.IsPositiveInfinity(X) Then Return 1.0
 
+			' From A + 1 upward the series needs too many terms, so 1 - Q(A, X) is used instead,
+			' Q from the continued fraction of the numeric library's incomplete gamma.
+			If X >= A + 1.0 Then Return 1.0 - NumericLibrary1.SpecialFunctions.UpperIncompleteGammaFraction(A, X)
+
 			' Compute the prefactor x^a e^-x / Gamma(a).
 			pn = System.Math.Exp(-X + A * System.Math.Log(X) - LnGamma(A))
-
-			' From A + 1 upward the series needs too many terms, so 1 - Q(A, X) is used instead,
-			' Q from its continued fraction (modified Lentz).
-			If X >= A + 1.0 Then
-				Dim b As Double = X + 1.0 - A
-				Dim c As Double = Double.MaxValue
-				Dim d As Double = 1.0 / b
-				Dim h As Double = d
-				Dim an As Double
-				For n = 1 To MAX_ITERATIONS
-					an = -n * (n - A)
-					b += 2.0
-					d = 1.0 / (an * d + b)
-					c = b + an / c
-					If h * d * c = h Then Exit For
-					h *= d * c
-				Next
-				Return 1.0 - h * pn
-			End If
 
 			' Calculate the sum of the expansion for gammaIncomplete.
 			ans = 1.0 / A
