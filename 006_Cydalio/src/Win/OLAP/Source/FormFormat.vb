@@ -183,9 +183,9 @@ Public Class FormFormat
                         ' separator this gives "#" followed by a space and the symbol.
                         sDecimalString = sDecimalString & " " & Me.cboSymbol.Text
                     End If
-                Case 5 ' Percentage
-                    ' With 1 decimal this gives "0.0%". The % specifier multiplies the value by
-                    ' 100.
+                Case 5, 6 ' Percentage, Scientific
+                    ' With 1 decimal this gives "0.0%" or "0.0E+00". The % specifier multiplies the
+                    ' value by 100.
                     sDecimalString = "0"
                     If Me.DecimalDigits > 0 Then
                         sDecimalString = sDecimalString & CurrentSystemNumberFormatInfo.NumberDecimalSeparator
@@ -193,16 +193,7 @@ Public Class FormFormat
                             sDecimalString = sDecimalString & "0"
                         Next
                     End If
-                    sDecimalString = sDecimalString & "%"
-                Case 6 ' Scientific
-                    sDecimalString = "0"
-                    If Me.DecimalDigits > 0 Then
-                        sDecimalString = sDecimalString & CurrentSystemNumberFormatInfo.NumberDecimalSeparator
-                        For i = 1 To Me.DecimalDigits
-                            sDecimalString = sDecimalString & "0"
-                        Next
-                    End If
-                    sDecimalString = sDecimalString & "E+00"
+                    sDecimalString = sDecimalString & If(Me.cboFormatTypes.SelectedIndex = 5, "%", "E+00")
                 Case 7 ' Custom
                     sDecimalString = Me.txtTypes.Text
             End Select
