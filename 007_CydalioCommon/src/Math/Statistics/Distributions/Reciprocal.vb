@@ -225,13 +225,17 @@ Namespace Math.Statistics.Distributions
 
             Dim dnm As Double, r As Double, Does As Boolean
 
-            ' Non-positive parameters, and X below Location or above Scale, give Double.MinValue
-            ' instead of 0. A NaN X fails every comparison and gets Double.MinValue too, and so
+            ' Non-positive parameters give Double.MinValue, and X below Location or above Scale
+            ' gives 0. A NaN X fails every comparison and gets Double.MinValue too, and so
             ' does every X when Location exceeds Scale.
             Does = mvarLocation > 0 And mvarScale > 0 And X >= mvarLocation And X <= mvarScale
 
             If Not Does Then
-                r = Double.MinValue
+                If mvarLocation > 0 And mvarScale > 0 And mvarLocation <= mvarScale And (X < mvarLocation Or X > mvarScale) Then
+                    r = 0
+                Else
+                    r = Double.MinValue
+                End If
             Else
                 ' Density is 1 / (X * ln(Scale/Location)). With Location 1, Scale 10 and X 2 this
                 ' is 1 / (2 * 2.3026) ≈ 0.217.
@@ -261,7 +265,11 @@ Namespace Math.Statistics.Distributions
             Does = A > 0 And B > 0 And X >= A And X <= B
 
             If Not Does Then
-                r = Double.MinValue
+                If A > 0 And B > 0 And A <= B And (X < A Or X > B) Then
+                    r = 0
+                Else
+                    r = Double.MinValue
+                End If
             Else
                 dnm = System.Math.Log(B / A)
                 dnm *= X
@@ -280,12 +288,18 @@ Namespace Math.Statistics.Distributions
             Dim r As Double
             Dim F As Boolean
 
-            ' The same range rule as PDF applies, so X outside [Location, Scale] gives
-            ' Double.MinValue rather than 0 or 1.
+            ' The same parameter rule as PDF applies; X below Location gives 0 and X above
+            ' Scale gives 1.
             F = mvarLocation > 0 And mvarScale > 0 And X >= mvarLocation And X <= mvarScale
 
             If Not F Then
-                r = Double.MinValue
+                If mvarLocation > 0 And mvarScale > 0 And mvarLocation <= mvarScale And X < mvarLocation Then
+                    r = 0
+                ElseIf mvarLocation > 0 And mvarScale > 0 And mvarLocation <= mvarScale And X > mvarScale Then
+                    r = 1
+                Else
+                    r = Double.MinValue
+                End If
             Else
                 ' ln(Location/X) / ln(Location/Scale) equals ln(X/Location) / ln(Scale/Location).
                 ' With Location 1 and Scale 10 it gives 0 at X = 1, 0.5 at X ≈ 3.162 and 1 at X =
@@ -315,7 +329,13 @@ Namespace Math.Statistics.Distributions
             Does = A > 0 And B > 0 And X >= A And X <= B
 
             If Not Does Then
-                r = Double.MinValue
+                If A > 0 And B > 0 And A <= B And X < A Then
+                    r = 0
+                ElseIf A > 0 And B > 0 And A <= B And X > B Then
+                    r = 1
+                Else
+                    r = Double.MinValue
+                End If
             Else
                 frc = System.Math.Log(A / B)
                 r = System.Math.Log(A / X) / frc
