@@ -170,6 +170,7 @@ Partial Public Class Distribution
     End Function
     <MethodImpl(MethodImplOptions.NoInlining)> Public Shared Function SemicircularPDF(X As Double, Location As Double, Scale As Double) As Double
         Dim left As Double, z As Double, constant As Double
+        If Scale > 0 And System.Math.Abs(X - Location) > Scale Then Return 0
         z = 1 - (System.Math.Pow((X - Location) / Scale, 2))
         left = 2 / (Scale * System.Math.PI)
         constant = left * System.Math.Sqrt(z)

@@ -139,7 +139,7 @@ Public Overrides Function PDF(ByVal X As Double) As Double
     Flag1 = mvarScale > 0
     
     If Flag1 Then
-        ' Outside the support [Location - Scale, Location + Scale] this returns NaN, not 0.
+        ' Outside the support [Location - Scale, Location + Scale] this returns 0.
         Flag2 = X >= mvarLocation - mvarScale And X <= mvarLocation + mvarScale
         If Flag2 Then
             ' For Location 0, Scale 2 and X 1, M is 0.75, P is 1/π, and the density is about
@@ -149,7 +149,7 @@ Public Overrides Function PDF(ByVal X As Double) As Double
             output = P * System.Math.Sqrt(M)
             PDF = output
         Else
-            output = Double.NaN
+            output = If(Double.IsNaN(X), Double.NaN, 0.0)
             PDF = output
         End If
     Else
@@ -172,7 +172,7 @@ Public Overloads Function PDF(ByVal X As Double, ByVal A As Double, ByVal B As D
             output = P * System.Math.Sqrt(M)
             Return output
         Else
-            output = Double.NaN
+            output = If(Double.IsNaN(X), Double.NaN, 0.0)
             Return output
         End If
     Else
@@ -195,7 +195,7 @@ Public Overrides Function CDF(ByVal X As Double) As Double
                 ' Scale 2 and X 1 give about 0.805.
                 output = 0.5 + 1 / System.Math.PI * (T * System.Math.Sqrt(M) + System.Math.Asin(T))
         Else
-                output = Double.NaN
+                output = If(X > mvarLocation + mvarScale, 1.0, If(X < mvarLocation - mvarScale, 0.0, Double.NaN))
         End If
         Else
             output = Double.NaN
@@ -215,7 +215,7 @@ Public Overloads Function CDF(ByVal X As Double, ByVal A As Double, ByVal B As D
             M = 1 - T ^ 2
             output = 0.5 + 1 / System.Math.PI * (T * System.Math.Sqrt(M) + System.Math.Asin(T))
     Else
-            output = Double.NaN
+            output = If(X > A + B, 1.0, If(X < A - B, 0.0, Double.NaN))
     End If
     Else
         output = Double.NaN
