@@ -347,8 +347,8 @@ Namespace Math.Statistics
                 .Mean = Location
                 ' The / operator returns Double even for Integer operands, so there is no integer
                 ' truncation, and DegreesOfFreedom = 2 yields positive infinity rather than an
-                ' exception. Example: Nu = 4 and Lambda = 1 give variance 2.
-                .Variance = (DegreesOfFreedom / (DegreesOfFreedom - 2)) * Scale ^ 2
+                ' exception; 1 or fewer is undefined (NaN). Example: Nu = 4 and Lambda = 1 give variance 2.
+                .Variance = If(DegreesOfFreedom > 1, (DegreesOfFreedom / (DegreesOfFreedom - 2)) * Scale ^ 2, Double.NaN)
                 .Kurtosis = 3 * ((DegreesOfFreedom - 2) ^ 2 * SpecialFunctions.Gamma(DegreesOfFreedom / 2 - 2) / 4 * SpecialFunctions.Gamma(DegreesOfFreedom / 2) - 1)
                 .Skew = 0
                 .Mod = Location

@@ -164,8 +164,10 @@ Namespace Math.Statistics.Distributions
     ''' <value>The variance value, Œ² ˚ / (˚ - 2)</value>
     Public Overrides ReadOnly Property Variance As Double
       Get
-        ' Example: Shape 4 and Scale 2 give 4 / 2 * 4 = 8. Shape 2 divides by zero and yields
-        ' positive infinity.
+        ' Example: Shape 4 and Scale 2 give 4 / 2 * 4 = 8. Shape above 1 up to 2 yields
+        ' positive infinity, and Shape of 1 or below is undefined (NaN).
+        If Not (mvarShape > 1.0) Then Return Double.NaN
+        If mvarShape <= 2.0 Then Return Double.PositiveInfinity
         Return mvarShape / (mvarShape - 2.0) * mvarScale ^ 2
       End Get
     End Property
