@@ -446,14 +446,14 @@ Partial Public Class Distribution
             .Variance = Num / Den
 
             'Kurtosis
-            Num = Shape ^ 3 * (LogShape - 3) * (LogShape * (3 * LogShape - 16 + 24))
-            Num += 12 * LogShape * Shape ^ 2 * (Shape - 4) * (Shape - 3)
+            Num = Shape ^ 3 * (LogShape - 3) * (LogShape * (3 * LogShape - 16) + 24)
+            Num += 12 * LogShape * Shape ^ 2 * (LogShape - 4) * (LogShape - 3)
             Num = Num + 6 * Shape * LogShape ^ 2 * (3 * LogShape - 14) + 12 * LogShape ^ 3
-            Den = 3 * Shape * System.Math.Sqrt(Shape * (LogShape - 2) + 2 * LogShape)
+            Den = 3 * Shape * (Shape * (LogShape - 2) + 2 * LogShape) ^ 2
             .Kurtosis = Num / Den
 
             'Skew
-            Num = System.Math.Sqrt(2) * (12 * Shape ^ 2 - 9 * LogShape * Shape * (Shape + 2) + 2 * LogShape * (Shape * (Shape + 3) + 3))
+            Num = System.Math.Sqrt(2) * (12 * Shape ^ 2 - 9 * LogShape * Shape * (Shape + 2) + 2 * LogShape ^ 2 * (Shape * (Shape + 3) + 3))
             Den = System.Math.Sqrt(Shape * (Shape * (LogShape - 2) + 2 * LogShape)) * (3 * Shape * (LogShape - 2) + 6 * LogShape)
             .Skew = Num / Den
 

@@ -164,7 +164,7 @@ Namespace Math.Statistics.Distributions
       Get
         Dim A, z, Result As Double
         A = System.Math.Log(mvarShape + 1)
-        z = System.Math.Sqrt(2) * (12 * mvarShape ^ 2 - 9 * A * mvarShape * (mvarShape + 2) + 2 * A * (mvarShape * (mvarShape _
+        z = System.Math.Sqrt(2) * (12 * mvarShape ^ 2 - 9 * A * mvarShape * (mvarShape + 2) + 2 * A ^ 2 * (mvarShape * (mvarShape _
             + 3) + 3))
         Result = z / (System.Math.Sqrt(mvarShape * (mvarShape * (A - 2) + 2 * A)) * (3 * mvarShape * (A - 2) + 6 * A))
         Return Result
@@ -174,10 +174,10 @@ Namespace Math.Statistics.Distributions
       Get
         Dim A, z As Double
         A = System.Math.Log(mvarShape + 1)
-        z = (mvarShape ^ 3 * (A - 3) * (A * (3 * A - 16 + 24)))
-        z += 12 * A * mvarShape ^ 2 * (mvarShape - 4) * (mvarShape - 3)
+        z = (mvarShape ^ 3 * (A - 3) * (A * (3 * A - 16) + 24))
+        z += 12 * A * mvarShape ^ 2 * (A - 4) * (A - 3)
         z = z + 6 * mvarShape * A ^ 2 * (3 * A - 14) + 12 * A ^ 3
-        Return z / (3 * mvarShape * System.Math.Sqrt(mvarShape * (A - 2) + 2 * A))
+        Return z / (3 * mvarShape * (mvarShape * (A - 2) + 2 * A) ^ 2)
       End Get
     End Property
 
