@@ -41,13 +41,13 @@ Public Class Triangular
             Return mvarScale
         End Get
         Set(ByVal Value As Double)
-            ' Shape is kept only while it stays above the new Scale. Otherwise it is moved to
-            ' Value + 1, so after any Scale assignment Shape exceeds Scale. For example, with
-            ' Shape 5, setting Scale to 3 leaves Shape at 4.
-            If mvarShape < Value Then
+            ' Shape is kept only while it stays at or below the new Scale. Otherwise it is moved to
+            ' Value, so after any Scale assignment Shape does not exceed Scale. For example, with
+            ' Shape 5, setting Scale to 3 leaves Shape at 3.
+            If mvarShape <= Value Then
                 mvarScale = Value
             Else
-                mvarScale = Value : mvarShape = Value + 1
+                mvarScale = Value : mvarShape = Value
             End If
         End Set
     End Property
@@ -62,12 +62,12 @@ Public Class Triangular
             Return mvarShape
         End Get
         Set(ByVal Value As Double)
-            ' This compares against the current Scale. A value at or above it is stored as Value +
-            ' 1, so with Scale 10, setting 12 stores 13 and setting 10 stores 11.
+            ' This compares against the current Scale. A value at or above it is stored as
+            ' Scale, so with Scale 10, setting 12 stores 10 and setting 10 stores 10.
             If Value < Scale Then
                 mvarShape = Value
             Else
-                mvarShape = Value + 1
+                mvarShape = mvarScale
             End If
         End Set
     End Property
@@ -123,16 +123,16 @@ Public Class Triangular
             Dim H As Double
             Dim L As Double
             Dim V As Double
-            ' Shape >= (Location + Shape) / 2 holds exactly when Shape >= Location, so the first
-            ' branch runs in that case. For 0, 10, 2 it gives Sqrt(20) / Sqrt(2), about 3.162.
-            L = (mvarLocation + mvarShape) / 2.0#
+            ' Shape >= (Location + Scale) / 2 holds when the mode is at or above the midpoint, so the
+            ' first branch runs in that case. 0, 10, 2 takes the second: 10 - Sqrt(80) / Sqrt(2), about 3.675.
+            L = (mvarLocation + mvarScale) / 2.0#
             If mvarShape >= L Then
                 V = 1 / System.Math.Sqrt(2.0#)
                 V = V * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarShape - mvarLocation))
                 H = mvarLocation + V
             Else
                 V = 1 / System.Math.Sqrt(2.0#)
-                V = V * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarShape - mvarShape))
+                V = V * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarScale - mvarShape))
                 H = mvarScale - V
             End If
             Return H
@@ -162,9 +162,9 @@ Public Class Triangular
             ' D repeats the variance numerator, so the result is V / (5 * D ^ 1.5). When all three
             ' parameters are equal, both V and N are zero and the result is NaN.
             D = mvarLocation ^ 2 + mvarScale ^ 2 - mvarScale * mvarShape + mvarShape ^ 2 - mvarLocation * (mvarScale + mvarShape)
-            V = mvarLocation + mvarScale + 2 * mvarShape
+            V = mvarLocation + mvarScale - 2 * mvarShape
             V = V * (2 * mvarLocation - mvarScale - mvarShape)
-            V = V * (mvarLocation - 2 * mvarScale - mvarShape)
+            V = V * (mvarLocation - 2 * mvarScale + mvarShape)
             V = V * System.Math.Sqrt(2.0#)
             N = 5 * System.Math.Sqrt(D ^ 3)
             Return V / N
@@ -200,9 +200,9 @@ Public Class Triangular
                 V = 1 / 2.0# * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarShape - mvarLocation))
                 H = mvarLocation + V
             Else
-                ' For 0, 10, 2 the ratio is 0.2, so this branch gives 10 - Sqrt(60) / 2, about
-                ' 6.127.
-                V = 1 / 2.0# * System.Math.Sqrt(3 * (mvarScale - mvarLocation) * (mvarShape - mvarLocation))
+                ' For 0, 10, 2 the ratio is 0.2, so this branch gives 10 - Sqrt(240) / 2, about
+                ' 2.254.
+                V = 1 / 2.0# * System.Math.Sqrt(3 * (mvarScale - mvarLocation) * (mvarScale - mvarShape))
                 H = mvarScale - V
             End If
             Return H
@@ -222,7 +222,7 @@ Public Class Triangular
                 V = 1 / 2.0# * System.Math.Sqrt(3 * (mvarScale - mvarLocation) * (mvarShape - mvarLocation))
                 H = mvarLocation + V
             Else
-                V = 1 / 2.0# * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarShape - mvarLocation))
+                V = 1 / 2.0# * System.Math.Sqrt((mvarScale - mvarLocation) * (mvarScale - mvarShape))
                 H = mvarScale - V
             End If
             Return H
@@ -255,7 +255,7 @@ Public Class Triangular
         Dim H As Double
         Dim VV As Double
         ' Outside the tested conditions the result is NaN rather than an exception.
-        If mvarShape < mvarScale And X < mvarLocation Then
+        If mvarShape < mvarScale And X >= mvarLocation And X <= mvarScale Then
             If X < mvarShape Then
                 VV = 2 * (X - mvarLocation)
                 H = (mvarScale - mvarLocation) * (mvarShape - mvarLocation)
@@ -280,7 +280,7 @@ Public Class Triangular
         Dim L As Double
         Dim H As Double
         Dim VV As Double
-        If C < B And X < A Then
+        If C < B And X >= A And X <= B Then
             If X < C Then
                 VV = 2 * (X - A)
                 H = (B - A) * (C - A)
@@ -299,7 +299,7 @@ Public Class Triangular
         Dim L As Double
         Dim H As Double
         Dim VV As Double
-        If mvarShape < mvarScale And X < mvarLocation Then
+        If mvarShape < mvarScale And X >= mvarLocation And X <= mvarScale Then
             If X < mvarShape Then
                 VV = (X - mvarLocation) ^ 2
                 L = (mvarScale - mvarLocation) * (mvarShape - mvarLocation)
@@ -307,7 +307,7 @@ Public Class Triangular
                 VV = mvarLocation * (mvarScale - mvarShape)
                 VV += mvarScale * (mvarShape - 2 * X)
                 VV += X ^ 2
-                L = (mvarLocation - mvarScale) / (mvarScale - mvarShape)
+                L = (mvarLocation - mvarScale) * (mvarScale - mvarShape)
             End If
             H = VV / L
         Else
@@ -323,7 +323,7 @@ Public Class Triangular
         Dim L As Double
         Dim H As Double
         Dim VV As Double
-        If C < B And X < A Then
+        If C < B And X >= A And X <= B Then
             If X < C Then
                 VV = (X - A) ^ 2
                 L = (B - A) * (C - A)
@@ -331,7 +331,7 @@ Public Class Triangular
                 VV = A * (B - C)
                 VV += B * (C - 2 * X)
                 VV += X ^ 2
-                L = (A - B) / (B - C)
+                L = (A - B) * (B - C)
             End If
             H = VV / L
         Else
