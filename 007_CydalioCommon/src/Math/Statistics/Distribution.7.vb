@@ -302,7 +302,7 @@ Namespace Math.Statistics
                 .Mean = (Location + Scale) / 2
                 .Variance = (Scale - Location) ^ 2 / 12
                 .Skew = 0
-                .Kurtosis = 1.2
+                .Kurtosis = -1.2
                 ' Every point of the interval is equally likely, so no single mode is reported.
                 .Mod = Double.NaN
                 .Median = (Location + Scale) / 2

@@ -115,7 +115,7 @@ Public Class Uniform
     ' Get kurtosis of distribution
     Public Overrides ReadOnly Property Kurtosis() As Double
         Get
-            Kurtosis = 6.0# / 5.0#
+            Kurtosis = -6.0# / 5.0#
         End Get
     End Property
 
@@ -183,12 +183,24 @@ Public Class Uniform
     ' Calculate value of cumulative distribution function at desired point
     Public Overrides Function CDF(ByVal X As Double) As Double
         ' Linear share of the range below X, e.g. Location 2, Scale 6, X 3 gives 0.25. Equal
-        ' bounds divide by zero, giving Infinity or NaN rather than an exception.
-        CDF = (X - mvarLocation) / (mvarScale - mvarLocation)
+        ' bounds with X at the bound divide by zero, giving NaN rather than an exception.
+        If X < mvarLocation Then
+            CDF = 0
+        ElseIf X > mvarScale Then
+            CDF = 1
+        Else
+            CDF = (X - mvarLocation) / (mvarScale - mvarLocation)
+        End If
     End Function
 
     Public Overloads Function CDF(ByVal X As Double, ByVal A As Double, ByVal B As Double) As Double
-        CDF = (X - A) / (B - A)
+        If X < A Then
+            CDF = 0
+        ElseIf X > B Then
+            CDF = 1
+        Else
+            CDF = (X - A) / (B - A)
+        End If
     End Function
 #End Region
 End Class
