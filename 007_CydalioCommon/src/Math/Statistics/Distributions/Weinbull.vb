@@ -101,7 +101,7 @@ Namespace Math.Statistics.Distributions
         Public Overrides ReadOnly Property Mean() As Double
             Get
                 'Return the mean value
-                Return Me.mvarLocation + Me.mvarScale * SpecialFunctions.Gamma(Me.mvarShape / (Me.mvarShape - 1))
+                Return Me.mvarLocation + Me.mvarScale * SpecialFunctions.Gamma(1 + 1 / Me.mvarShape)
             End Get
         End Property
 
@@ -109,8 +109,8 @@ Namespace Math.Statistics.Distributions
             Get
                 'Return the median value
                 Dim Ret As Double
-                Ret = System.Math.Sqrt((Me.mvarShape - 1) / Me.mvarShape)
-                Ret = Ret * System.Math.Log(2)
+                Ret = System.Math.Pow(System.Math.Log(2), 1 / Me.mvarShape)
+                Ret = Me.mvarScale * Ret
                 Ret = Me.mvarLocation + Ret
                 Return Ret
             End Get
@@ -125,8 +125,8 @@ Namespace Math.Statistics.Distributions
                 ' For Shape at or below 1 the mode is Location itself.
                 If (Me.mvarShape <= 1) Then
                 Else
-                    Ret = System.Math.Sqrt((Me.mvarShape - 1) / Me.mvarShape)
-                    Ret = Ret * System.Math.Pow(Me.mvarScale, Me.mvarShape)
+                    Ret = System.Math.Pow((Me.mvarShape - 1) / Me.mvarShape, 1 / Me.mvarShape)
+                    Ret = Ret * Me.mvarScale
                     Ret = Me.mvarLocation + Ret
                 End If
 
@@ -208,8 +208,8 @@ Namespace Math.Statistics.Distributions
                 'Return the first quartile
                 Dim Ret As Double
 
-                Ret = System.Math.Sqrt((Me.mvarShape - 1) / Me.mvarShape)
-                Ret = Ret * System.Math.Log(4 / 3)
+                Ret = System.Math.Pow(System.Math.Log(4 / 3), 1 / Me.mvarShape)
+                Ret = Me.mvarScale * Ret
                 Ret = Me.mvarLocation + Ret
 
                 Return Ret
@@ -221,8 +221,8 @@ Namespace Math.Statistics.Distributions
                 'Return the third quartile
                 Dim Ret As Double
 
-                Ret = System.Math.Sqrt((Me.mvarShape - 1) / Me.mvarShape)
-                Ret = Ret * System.Math.Log(4)
+                Ret = System.Math.Pow(System.Math.Log(4), 1 / Me.mvarShape)
+                Ret = Me.mvarScale * Ret
                 Ret = Me.mvarLocation + Ret
 
                 Return Ret
@@ -295,8 +295,10 @@ Namespace Math.Statistics.Distributions
             ' With Location 0, Scale 1, Shape 1 and X = 1, this is 1 - e^-1, about 0.632.
             Ret1 = 1 - System.Math.Exp(Ret2)
 
-            ' X equal to Location also returns NaN, not 0.
+            ' X at or below Location returns 0.
             If (Me.mvarScale > 0 And Me.mvarShape > 0 And X > Me.mvarLocation) Then
+            ElseIf (Me.mvarScale > 0 And Me.mvarShape > 0 And X <= Me.mvarLocation) Then
+                Ret1 = 0
             Else
                 Ret1 = Double.NaN
             End If
@@ -305,7 +307,7 @@ Namespace Math.Statistics.Distributions
         End Function
 
         ''' <summary>
-        ''' This overload uses A, B and C as in the four-argument PDF, with the same NaN rule.
+        ''' This overload uses A, B and C as in the four-argument PDF; X at or below A gives 0.
         ''' </summary>
         Public Overloads Function CDF(ByVal X As Double, ByVal A As Double, ByVal B As Double, ByVal C As Double) As Double
             'Return the CDF of the distribution
@@ -316,6 +318,8 @@ Namespace Math.Statistics.Distributions
             Ret1 = 1 - System.Math.Exp(Ret2)
 
             If (B > 0 And C > 0 And X > A) Then
+            ElseIf (B > 0 And C > 0 And X <= A) Then
+                Ret1 = 0
             Else
                 Ret1 = Double.NaN
             End If
