@@ -6,7 +6,7 @@ Imports Cydalio.Common.Math.Statistics.Distribution
 Namespace Math.Statistics
 
     ''' <summary>
-    ''' Holds one count per bin and, for each bin, a row of DataRanges whose columns 1 and 2 are
+    ''' Holds one count per bin and, for each bin, a row of DataRanges whose columns 0 and 1 are
     ''' used by the lookups below. Every total and statistic is fixed in the constructor, and the
     ''' class has no setters.
     ''' </summary>
@@ -111,9 +111,9 @@ Namespace Math.Statistics
         End Property
         Public ReadOnly Property DataRangeStep() As Double
             Get
-                ' This is the width of the first bin only, e.g. row 0 with columns 1 and 2 at 10
+                ' This is the width of the first bin only, e.g. row 0 with columns 0 and 1 at 10
                 ' and 15 gives 5. It holds for every bin only when all bins are equally wide.
-                Return mvarDataRanges(0, 2) - mvarDataRanges(0, 1)
+                Return mvarDataRanges(0, 1) - mvarDataRanges(0, 0)
             End Get
         End Property
         Default Public ReadOnly Property Data(ByVal Index As Integer) As Double
@@ -122,7 +122,7 @@ Namespace Math.Statistics
                 Dim vFound As Boolean
                 vFound = Index < mvaFrequencyMemberCount
                 If vFound Then
-                    vData = (mvarDataRanges(Index, 2) - mvarDataRanges(Index, 2)) / 2
+                    vData = (mvarDataRanges(Index, 0) + mvarDataRanges(Index, 1)) / 2
                 Else
                     vData = -1
                 End If
@@ -190,7 +190,7 @@ Namespace Math.Statistics
             Get
                 Dim vError As Double, vSquareError As Double
                 vError = System.Math.Abs(DataValue - DataFromDistribution(DataValue, DistributionType, Parameters))
-                vSquareError = System.Math.Sqrt(System.Math.Pow(vError, 2))
+                vSquareError = System.Math.Pow(vError, 2)
                 Return vSquareError
             End Get
         End Property
@@ -289,7 +289,7 @@ Namespace Math.Statistics
                 ' Bins are scanned from the first, and the first match wins.
                 vIndexMax = mvaFrequencyMemberCount - 1
                 For vIndex = vIndexMin To vIndexMax
-                    vFound = (mvarDataRanges(vIndex, 1) >= DataValue) And (mvarDataRanges(vIndex, 2) >= DataValue)
+                    vFound = (mvarDataRanges(vIndex, 0) <= DataValue) And (mvarDataRanges(vIndex, 1) >= DataValue)
                     If vFound Then
                         ' Leaving early keeps vIndex on the matching bin. If no bin matches, the
                         ' loop ends with vFound False and -1 is returned.
@@ -329,7 +329,7 @@ Namespace Math.Statistics
                 vIndexMin = 0
                 vIndexMax = mvaFrequencyMemberCount - 1
                 For vIndex = vIndexMin To vIndexMax
-                    vFound = (mvarDataRanges(vIndex, 1) >= DataValue) And (mvarDataRanges(vIndex, 2) >= DataValue)
+                    vFound = (mvarDataRanges(vIndex, 0) <= DataValue) And (mvarDataRanges(vIndex, 1) >= DataValue)
                     If vFound Then
                         Exit For
                     End If
@@ -348,7 +348,7 @@ Namespace Math.Statistics
                 vIndexMin = 0
                 vIndexMax = mvaFrequencyMemberCount - 1
                 For vIndex = vIndexMin To vIndexMax
-                    vFound = (mvarDataRanges(vIndex, 1) >= DataValue) And (mvarDataRanges(vIndex, 2) >= DataValue)
+                    vFound = (mvarDataRanges(vIndex, 0) <= DataValue) And (mvarDataRanges(vIndex, 1) >= DataValue)
                     If vFound Then
                         Exit For
                     End If
@@ -384,7 +384,7 @@ Namespace Math.Statistics
                 Dim vFound As Boolean
                 vIndexMax = mvaFrequencyMemberCount - 1
                 For vIndex = vIndexMin To vIndexMax
-                    vFound = (mvarDataRanges(vIndex, 1) >= DataValue) And (mvarDataRanges(vIndex, 2) >= DataValue)
+                    vFound = (mvarDataRanges(vIndex, 0) <= DataValue) And (mvarDataRanges(vIndex, 1) >= DataValue)
                     If vFound Then
                         Exit For
                     End If
@@ -443,7 +443,7 @@ Namespace Math.Statistics
                 vFound = Index < mvaFrequencyMemberCount
                 If vFound Then
                     vFrequencyPDF = FrequencyPDF(Index, DistributionType, Parameters)
-                    FrequencyFromDistribution = Index * vFrequencyPDF
+                    FrequencyFromDistribution = mvarDataMemberCount * vFrequencyPDF
                 Else
                     FrequencyFromDistribution = 0.0#
                 End If
@@ -456,11 +456,10 @@ Namespace Math.Statistics
                 Dim vFrequencyFromDistribution As Double
                 Dim vFrequencyPDF As Double
                 Dim vIndex As Double
-                ' A DataValue in no bin gives index -1, which is used as is, both for X and as the
-                ' multiplier.
+                ' A DataValue in no bin gives index -1, which is used as is for X.
                 vIndex = FrequencyIndex(DataValue)
                 vFrequencyPDF = Me.FrequencyPDF(vIndex, DistributionType, Parameters)
-                vFrequencyFromDistribution = vIndex * vFrequencyPDF
+                vFrequencyFromDistribution = mvarDataMemberCount * vFrequencyPDF
                 Return vFrequencyFromDistribution
             End Get
         End Property
@@ -542,7 +541,7 @@ Namespace Math.Statistics
                 If vFound Then
                     vFrequency = Me.Frequency(Index)
                     vError = System.Math.Abs(vFrequency - Me.FrequencyFromDistribution(Index, DistributionType, Parameters))
-                    vSquareError = System.Math.Sqrt(System.Math.Pow(vError, 2))
+                    vSquareError = System.Math.Pow(vError, 2)
                     Return vSquareError
                 Else
                     Return 0.0#
@@ -557,7 +556,7 @@ Namespace Math.Statistics
                 Dim vFrequency As Double
                 vFrequency = Me.Frequency(DataValue)
                 vError = System.Math.Abs(vFrequency - FrequencyFromDistribution(Me.FrequencyIndex(DataValue), DistributionType, Parameters))
-                vSquareError = System.Math.Sqrt(System.Math.Pow(vError, 2))
+                vSquareError = System.Math.Pow(vError, 2)
                 Return vSquareError
             End Get
         End Property
