@@ -48,15 +48,14 @@ Public Class Utilities
 
     Public Shared Function RoundNumber(ByRef RoundN As Double, Optional ByVal Decimals As Integer = 2) As Double
         Try
-            Dim factor As Integer = System.Math.Pow(10, Decimals)
+            Dim factor As Double = System.Math.Pow(10, Decimals)
             Dim t As Double = 0
-            ' CLng rounds halves to even, e.g. 1.125 with Decimals = 2 gives 112.5, then 112, then
-            ' 1.12. If the product overflows Long, the exception is caught and the function
-            ' returns 0.
-            t = CLng(RoundN * factor) / factor
+            ' Math.Round rounds halves to even, e.g. 1.125 with Decimals = 2 gives 112.5, then 112, then
+            ' 1.12.
+            t = System.Math.Round(RoundN * factor) / factor
             Return t
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
@@ -171,6 +170,7 @@ Public Class Utilities
         ValidCard = False
         ' if card has invalid character(s) in, return false for this function
         If IsNumeric(CardNumber) = False Then ValidCard = False : Exit Function
+        If Not System.Text.RegularExpressions.Regex.IsMatch(CardNumber, "\A[0-9]+\z") Then ValidCard = False : Exit Function
 
         If CInt(Left$(CardNumber, 4)) = 2131 Or CInt(Left$(CardNumber, 4)) = 1800 Then 'JCB (Len():15; prefix:2131 And 1800)
             If Not (Len(CardNumber) = 15) Then ValidCard = False : Exit Function
