@@ -526,9 +526,9 @@ Namespace Math
 			' Red is taken from the lowest byte, Green from the second and Blue from the third.
 			' For &HFF8040 this gives Red 64, Green 128, Blue 255 and Alpha 0.
 			RgbQuad.Red = Value And 255
-			RgbQuad.Green = (Value \ 256) And 255
-			RgbQuad.Blue = (Value \ 65536) And 255
-			RgbQuad.Alpha = (Value \ 16777216) And 255
+			RgbQuad.Green = (Value >> 8) And 255
+			RgbQuad.Blue = (Value >> 16) And 255
+			RgbQuad.Alpha = (Value >> 24) And 255
 
 			Return RgbQuad
 
