@@ -150,7 +150,7 @@ Namespace Math
         ''' spare slot at index PolygonVertices, which is overwritten with the first vertex to close
         ''' the ring, so the caller's array contents change.
         ''' </summary>
-        Public Shared Sub PointInsidePolygon(ByVal PolygonPointsX() As Double, ByVal PolygonPointsY() As Double, ByVal PolygonVertices As Integer, ByVal PointToTest As Geometry.Coordinate2D, ByVal Status As PolygonTestEnum)
+        Public Shared Sub PointInsidePolygon(ByVal PolygonPointsX() As Double, ByVal PolygonPointsY() As Double, ByVal PolygonVertices As Integer, ByVal PointToTest As Geometry.Coordinate2D, ByRef Status As PolygonTestEnum)
             Dim AngleTotal, Theta1, RotatedX, RotatedY, DTheta, TestPrec As Double
             Dim Index As Integer
             Dim FlagBool As Boolean
@@ -164,7 +164,7 @@ Namespace Math
             End If
 
             'SEE IF POINT IS COINCIDENT WITH ONE OF THE VERTICES
-            For Index = 0 To PolygonVertices
+            For Index = 0 To PolygonVertices - 1
                 FlagBool = (PointToTest.X = PolygonPointsX(Index)) And (PointToTest.Y = PolygonPointsY(Index))
                 If FlagBool = True Then
                     Status = PolygonTestEnum.PointOnPolygonVertex : Exit Sub
@@ -190,9 +190,9 @@ Namespace Math
                 DTheta = System.Math.Atan2(RotatedY, RotatedX)
 
                 'SEE IF POINT IS ON POLYGON EDGE
-                FlagBool = (DTheta = TestPrec)
-                ' Atan2 returns exactly pi only when the two vertices lie on opposite sides of the
-                ' point along one straight line, which is the point sitting on that edge.
+                FlagBool = (System.Math.Abs(System.Math.Abs(DTheta) - TestPrec) < 0.0001)
+                ' Atan2 returns plus or minus pi, within rounding, only when the two vertices lie on
+                ' opposite sides of the point along one straight line, which is the point sitting on that edge.
                 If FlagBool = True Then
                     Status = PolygonTestEnum.PointOnPolygonEdge : Exit Sub
                 End If
@@ -213,7 +213,7 @@ Namespace Math
         ''' <summary>
         ''' Same as the Coordinate2D overload, with the test point given as X1, Y1.
         ''' </summary>
-        Public Shared Sub PointInsidePolygon(ByVal PolygonPointsX() As Double, ByVal PolygonPointsY() As Double, ByVal PolygonVertices As Integer, ByVal X1 As Double, ByVal Y1 As Double, ByVal Status As PolygonTestEnum)
+        Public Shared Sub PointInsidePolygon(ByVal PolygonPointsX() As Double, ByVal PolygonPointsY() As Double, ByVal PolygonVertices As Integer, ByVal X1 As Double, ByVal Y1 As Double, ByRef Status As PolygonTestEnum)
             Dim AngleTotal, Theta1, RotatedX, RotatedY, DTheta, TestPrec As Double
             Dim Index As Integer
             Dim FlagBool As Boolean
@@ -227,7 +227,7 @@ Namespace Math
             End If
 
             'SEE IF POINT IS COINCIDENT WITH ONE OF THE VERTICES
-            For Index = 0 To PolygonVertices
+            For Index = 0 To PolygonVertices - 1
                 FlagBool = (X1 = PolygonPointsX(Index)) And (Y1 = PolygonPointsY(Index))
                 If FlagBool = True Then
                     Status = PolygonTestEnum.PointOnPolygonVertex : Exit Sub
@@ -250,7 +250,7 @@ Namespace Math
                 DTheta = System.Math.Atan2(RotatedY, RotatedX)
 
                 'SEE IF POINT IS ON POLYGON EDGE
-                FlagBool = (DTheta = TestPrec)
+                FlagBool = (System.Math.Abs(System.Math.Abs(DTheta) - TestPrec) < 0.0001)
                 If FlagBool = True Then
                     Status = PolygonTestEnum.PointOnPolygonEdge : Exit Sub
                 End If
