@@ -119,11 +119,16 @@ Namespace Network
 
             Dim r As SearchResult
             Dim groupEntry As DirectoryEntry
-            For Each r In adSearch.FindAll()
-                groupEntry = r.GetDirectoryEntry
-                ' NativeGuid is unique per entry, so each key holds exactly one name.
-                mailGroups.Add(groupEntry.NativeGuid, groupEntry.Properties("name").Value.ToString)
-            Next
+            Using results As SearchResultCollection = adSearch.FindAll()
+                For Each r In results
+                    groupEntry = r.GetDirectoryEntry
+                    ' NativeGuid is unique per entry, so each key holds exactly one name.
+                    mailGroups.Add(groupEntry.NativeGuid, groupEntry.Properties("name").Value.ToString)
+                    groupEntry.Dispose()
+                Next
+            End Using
+            adSearch.SearchRoot.Dispose()
+            adSearch.Dispose()
 
             Return mailGroups
         End Function
@@ -150,9 +155,13 @@ Namespace Network
 
             Dim r As SearchResult
 
-            For Each r In adSearch.FindAll
-                groupUsers.Add(r.GetDirectoryEntry.NativeGuid, r.GetDirectoryEntry.Properties("sAMAccountName").Value.ToString)
-            Next
+            Using results As SearchResultCollection = adSearch.FindAll
+                For Each r In results
+                    groupUsers.Add(r.GetDirectoryEntry.NativeGuid, r.GetDirectoryEntry.Properties("sAMAccountName").Value.ToString)
+                Next
+            End Using
+            adSearch.SearchRoot.Dispose()
+            adSearch.Dispose()
 
             Return groupUsers
         End Function
@@ -187,14 +196,18 @@ Namespace Network
 
             ' One extra directory search runs for every group and organizational unit in the
             ' domain, so the cost grows with the size of the domain.
-            For Each sr In adSearch.FindAll()
-                de = sr.GetDirectoryEntry
+            Using results As SearchResultCollection = adSearch.FindAll()
+                For Each sr In results
+                    de = sr.GetDirectoryEntry
 
-                If CheckIfUserBelongsToGroup(de, userDirectoryEntry) Then
-                    mailGroups.Add(de.NativeGuid, de.Properties("name").Value.ToString)
-                End If
+                    If CheckIfUserBelongsToGroup(de, userDirectoryEntry) Then
+                        mailGroups.Add(de.NativeGuid, de.Properties("name").Value.ToString)
+                    End If
 
-            Next
+                Next
+            End Using
+            adSearch.SearchRoot.Dispose()
+            adSearch.Dispose()
 
             Return mailGroups
         End Function
@@ -218,7 +231,7 @@ Namespace Network
             Return accounts
         End Function
         Public Shared Function GetFileOwner(ByVal Filename As String) As String
-            Dim mngtObj As System.Management.ManagementObject = New System.Management.ManagementObject("Win32_LogicalFileSecuritySetting.path='" & Filename & "'")
+            Dim mngtObj As System.Management.ManagementObject = New System.Management.ManagementObject("Win32_LogicalFileSecuritySetting.path='" & Replace(Replace(Filename, "\", "\\"), "'", "\'") & "'")
 
             ' GetSecurityDescriptor returns an output object whose Descriptor holds the security
             ' descriptor. Its Owner is a trustee carrying Domain and Name.
@@ -268,7 +281,7 @@ Namespace Network
                 ldapDomain = domain.GetDirectoryEntry().Path
 
             Catch ex As DirectoryServicesCOMException
-                ldapDomain = ex.Message.ToString
+                Throw
             End Try
             Return ldapDomain
         End Function
@@ -355,6 +368,9 @@ Namespace Network
                 searchFilter(4) = " domain"
                 ' Callers catch this exception type to detect a missing object, so it must stay a
                 ' NullReferenceException.
+                entry.Close()
+                entry.Dispose()
+                adSearch.Dispose()
                 Throw New NullReferenceException(String.Concat(searchFilter))
             End If
 
