@@ -43,7 +43,7 @@ Public Class Helper
      Integer, ByVal Domain As IntPtr, ByVal ResumeHandle As Integer) _
      As Integer
 
-    Private Declare Function NetShareCheck Lib "netapi32.dll" (ByVal servername As Byte, ByVal device As Byte, ByVal sharetype As Long) As Long
+    Private Declare Unicode Function NetShareCheck Lib "netapi32.dll" (ByVal servername As String, ByVal device As String, ByRef sharetype As ShareTypeEnum) As Integer
     Private Declare Function NetApiBufferFree Lib "netapi32" (ByVal Buffer As Integer) As Integer
     Private Declare Function lstrlenW Lib "kernel32" (ByVal lpString As Integer) As Integer
 
@@ -120,7 +120,7 @@ Public Class Helper
         Else  ' W2K or NT
             SlashPosition = QualifiedName.LastIndexOf("\")
 
-            If SlashPosition = 0 Then
+            If SlashPosition <= 0 Then
                 Return ""
             Else
                 Return QualifiedName.Substring(0, SlashPosition)
@@ -188,12 +188,12 @@ Public Class Helper
                     If ServiceController(Index).ServiceName.Substring(0, SecondaryNetworkServiceFilter.ServiceName.Length) = SecondaryNetworkServiceFilter.ServiceName Then
                         If SecondaryNetworkServiceFilter.ServiceIsActive Then
                             If NTServiceController.GetServiceState(ServerInfo.QualifiedName, ServiceController(Index).ServiceName) = ServiceProcess.ServiceControllerStatus.Running Then
-                                ' The instance part is always cut at the last "$", whatever
-                                ' delimiter the filter names, so "SVC$ONE" adds "ONE".
-                                Instances.Add(GetInstanceName(ServiceController(Index).ServiceName, "$"))
+                                ' The instance part is cut at the last occurrence of the filter's
+                                ' delimiter, so "SVC$ONE" adds "ONE" when the delimiter is "$".
+                                Instances.Add(GetInstanceName(ServiceController(Index).ServiceName, SecondaryNetworkServiceFilter.ServiceInstanceDelimiter))
                             End If
                         Else
-                            Instances.Add(GetInstanceName(ServiceController(Index).ServiceName, "$"))
+                            Instances.Add(GetInstanceName(ServiceController(Index).ServiceName, SecondaryNetworkServiceFilter.ServiceInstanceDelimiter))
                         End If
                     End If
                 End If
@@ -221,7 +221,7 @@ Public Class Helper
         ConvertedServerName = StringToByteArray(ServerName)
         ConvertedDeviceName = StringToByteArray(DeviceName)
         udtShareType = ShareTypeEnum.ShareDisk
-        If NetShareCheck(ConvertedServerName(0), ConvertedDeviceName(0), udtShareType) = 0 Then
+        If NetShareCheck(ServerName, DeviceName, udtShareType) = 0 Then
             IsSharedDevice = udtShareType
         Else
             IsSharedDevice = ShareTypeEnum.ShareNone
@@ -436,6 +436,7 @@ Public Class Helper
                 NetApiBufferFree(Buffer)
             End Try
         Else
+            If Not Buffer.Equals(IntPtr.Zero) Then NetApiBufferFree(Buffer)
             mvarLastError = "API call failed"
             Return False
         End If
@@ -496,7 +497,7 @@ Public Class Helper
         For i = 0 To InputString.Length - 1
             TempStringChar = Mid(InputString, i + 1, 1)
 
-            TempByte = TempStringChar
+            TempByte = CByte(AscW(TempStringChar) And &HFF)
             ReturnBytes(i) = TempByte
         Next
         Return ReturnBytes
