@@ -114,7 +114,6 @@ Namespace Network
                 ' recognises as the default instance.
                 Instance = "(default)"
             End If
-            Me.mvarDomain = DomainName
             Me.mvarServer = ServerName
             Me.mvarInstance = Instance
         End Sub
@@ -153,7 +152,7 @@ Namespace Network
             Get
                 Dim strQualifiedName As String
                 If Not (Me.mvarDomain = "") Then
-                    If Me.mvarDomain = "" Then
+                    If Not Me.mvarIsOnOtherNetwork Then
                         strQualifiedName = Me.mvarDomain & "\" & Me.mvarServer
                     Else
                         strQualifiedName = "\\" & Me.mvarServer
