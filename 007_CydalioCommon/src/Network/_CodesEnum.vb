@@ -47,12 +47,12 @@ Public Enum ResourceTypeEnum
    ''<summary>Printer resources</summary>
    RESOURCETYPE_PRINT = &H2
    ''<summary>Reserved</summary>
-   RESOURCETYPE_RESERVED = &H3
+   RESOURCETYPE_RESERVED = &H8
 End Enum
 
 ''' <summary>
-''' Members up to 8 are single bits. 10 is decimal, equal to &amp;HA, which is CONTAINER and SIBLING
-''' together. 11 adds CONNECTABLE and leaves out NOLOCALDEVICE.
+''' Members up to &amp;H10 are single bits. &amp;H13 is CONNECTABLE, CONTAINER and ATTACHED
+''' together.
 ''' </summary>
 Public Enum ResourceUsageEnum
    ''<summary>Resource is a connectable resource.</summary>
@@ -64,9 +64,9 @@ Public Enum ResourceUsageEnum
    ''<summary>Resource is a sibling.</summary>
    RESOURCEUSAGE_SIBLING = &H8
    ''<summary>Resource is attached.</summary>
-   RESOURCEUSAGE_ATTACHED = 10
+   RESOURCEUSAGE_ATTACHED = &H10
    ''<summary>All resources.</summary>
-   RESOURCEUSAGE_ALL = 11
+   RESOURCEUSAGE_ALL = &H13
 End Enum
 #End Region
 
