@@ -175,7 +175,8 @@ Public Class HtmlParser
         reNext = New Regex(mvarCurrentExpression, RegexOptions.IgnoreCase)
 
         ' TextToParse must be set before each parse; Regex.Match throws on Nothing.
-        objMatch = reNext.Match(mvarTextToParse)
+        Dim parsedText As String = mvarTextToParse
+        objMatch = reNext.Match(parsedText)
 
         Do While objMatch.Success
 
@@ -200,8 +201,8 @@ Public Class HtmlParser
 
         RaiseEvent ParseFinshed()
 
-        ' A later parse needs the text set again.
-        mvarTextToParse = ""
+        ' A later parse needs the text set again; text assigned since this parse began is kept.
+        Interlocked.CompareExchange(mvarTextToParse, "", parsedText)
 
     End Sub
     'Sub DoParse
