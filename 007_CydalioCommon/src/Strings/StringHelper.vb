@@ -110,6 +110,7 @@ Namespace Strings
                     ' Only the first address DNS returns is used.
                     oAddress = oIPs.AddressList(0)
                     strIP = oAddress.ToString
+                    If oAddress.AddressFamily = AddressFamily.InterNetworkV6 Then strIP = String.Concat("[", strIP, "]")
                 Else
                     strIP = TargetMachine
                 End If
@@ -137,6 +138,7 @@ Namespace Strings
                 oIPs = Dns.GetHostEntry(GetCurrentMachineName)
                 oAddress = oIPs.AddressList(0)
                 strIP = oAddress.ToString
+                If oAddress.AddressFamily = AddressFamily.InterNetworkV6 Then strIP = String.Concat("[", strIP, "]")
                 strURL = "tcp://"
                 strURL = String.Concat(strURL, strIP, ":")
                 strURL = String.Concat(strURL, PortNumber.ToString, "/")
