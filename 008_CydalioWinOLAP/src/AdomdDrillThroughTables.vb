@@ -46,10 +46,12 @@ Partial Public Class AdomdDrillThroughTable
     End Sub
 
     ''' <summary>
-    ''' Clears the grid, then fills it from a new connection each call; any exception is swallowed
-    ''' and leaves the grid as far as it got.
+    ''' Clears the grid, then fills it from a new connection each call; any exception is passed
+    ''' to the caller and leaves the grid as far as it got.
     ''' </summary>
     Public Overrides Sub ExecuteQuery()
+
+        Dim blnUpdating As Boolean = False
 
         Try
 
@@ -138,6 +140,7 @@ Partial Public Class AdomdDrillThroughTable
                             End If
 
                             Me.BeginUpdate()
+                            blnUpdating = True
 
                             ' Set columns
                             Me.Rows.Count = 0
@@ -200,6 +203,7 @@ Partial Public Class AdomdDrillThroughTable
 
                             Me.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.SingleColumn
 
+                            blnUpdating = False
                             Me.EndUpdate()
 
 
@@ -218,6 +222,13 @@ Partial Public Class AdomdDrillThroughTable
             End Using
 
         Catch ex As System.Exception
+
+            If blnUpdating Then
+                blnUpdating = False
+                Me.EndUpdate()
+            End If
+
+            Throw
 
         End Try
 

@@ -68,7 +68,7 @@ Public Class FormDrillThrough
         Try
 
             ' If this fails, DrillThroughTable stays Nothing. The export and max-rows handlers
-            ' check for that, and ExecuteQuery's own catch absorbs the call.
+            ' check for that, and ExecuteQuery's own catch shows the error.
             Me.DrillThroughTable = Cydalio.Win.OLAP.AdomdDrillThroughTable.CreateInstance(MyPivotTable, MyAction)
 
             ' Read once here, from the designer's Office2010Black style. Setting ColorSchema later
@@ -106,6 +106,7 @@ Public Class FormDrillThrough
             Me.DrillThroughTable.ExecuteQuery()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Drill Through", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End Try
         Exit Sub
