@@ -71,7 +71,7 @@ Public Class AdomdPivotCell
             mvarCell = CType(R, Microsoft.AnalysisServices.AdomdClient.Cell)
         End If
 
-        Found = RowCount > 0
+        Found = RowCount > 0 OrElse ColCount > 0
         If Found Then
             'Looking at the cell band rows of the selected column
             For RowLevel = 0 To RowCount - 1
@@ -97,7 +97,7 @@ Public Class AdomdPivotCell
                             ' ignored.
                             Result = Not Mb.LevelName.Equals("[Measures].[MeasuresLevel]") AndAlso Mb.UniqueName.Equals(RowMember.UniqueName)
                             If Result Then
-                                RowMembers.Add(Mb)
+                                ColMembers.Add(Mb)
                             End If
                         End If
                     End If
