@@ -299,7 +299,7 @@ Partial Public Class AdomdPivotGraph3D
 
             'footer style
             mvarStyle = PivotGraph3DSetting.FooterStyle
-            mvarFooterStyle = Style
+            mvarFooterStyle = Footer.Style
             mvarStyle.Autowrap = mvarFooterStyle.Autowrap
             mvarStyle.BackColor1 = mvarFooterStyle.BackColor
             mvarStyle.BackColor2 = mvarFooterStyle.BackColor2
@@ -354,7 +354,7 @@ Partial Public Class AdomdPivotGraph3D
 
             'header style
             mvarStyle = PivotGraph3DSetting.HeaderStyle
-            mvarHeaderStyle = Style
+            mvarHeaderStyle = Header.Style
             mvarStyle.Autowrap = mvarHeaderStyle.Autowrap
             mvarStyle.BackColor1 = mvarHeaderStyle.BackColor
             mvarStyle.BackColor2 = mvarHeaderStyle.BackColor2
@@ -384,7 +384,7 @@ Partial Public Class AdomdPivotGraph3D
 
             'legend style
             mvarStyle = PivotGraph3DSetting.LegendStyle
-            mvarLegendStyle = Style
+            mvarLegendStyle = Legend.Style
             mvarStyle.Autowrap = mvarLegendStyle.Autowrap
             mvarStyle.BackColor1 = mvarLegendStyle.BackColor
             mvarStyle.BackColor2 = mvarLegendStyle.BackColor2
