@@ -124,8 +124,8 @@ Partial Public Class AdomdPivotTable
                                     ' Values are clamped: below -1.0E+308, such as negative
                                     ' infinity, they store 0; above 1.0E+308 they store
                                     ' 1.0E+308; a value like 250 stays 250. A non-numeric
-                                    ' Value makes CDbl throw, and the empty Catch then ends
-                                    ' the whole pass.
+                                    ' Value makes CDbl throw, and the Catch then ends the
+                                    ' whole pass and passes the error on to the caller.
                                     If CDbl(myCell.Value) < -1.0E+308 Then
                                         anIconSetArray.SetValue(0, IconSetCellIndex, 1)
                                     ElseIf CDbl(myCell.Value) > 1.0E+308 Then
@@ -223,7 +223,7 @@ Partial Public Class AdomdPivotTable
                     Next
             End Select
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
