@@ -211,6 +211,9 @@ Partial Public Class AdomdPivotTable
 
                     ExecuteQuery(mdx, False)
 
+                Else
+                    mvarHistoryOn = True
+
                 End If
 
             Else

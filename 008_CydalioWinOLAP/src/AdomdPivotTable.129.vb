@@ -56,6 +56,8 @@ Inherits PivotTable
                             ' leaves the current grid as it is.
                             If Not String.IsNullOrWhiteSpace(str) Then
                                 ExecuteQuery(str, False)
+                            Else
+                                mvarHistoryOn = True
                             End If
                         Else
                             mvarHistoryOn = True 'Turn history off
