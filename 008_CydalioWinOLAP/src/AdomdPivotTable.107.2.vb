@@ -123,10 +123,10 @@ Partial Public Class AdomdPivotTable
                     MyDrillDownMenuLevel = Nothing
 
                     ' Maps the ADOMD member onto the parser model of the first cube by unique
-                    ' names. If the dimension lookup returns Nothing, reading Hierarchies
-                    ' throws. If it returns a type other than ParserDimension, DirectCast
+                    ' names. If the dimension lookup returns Nothing, no hierarchy is
+                    ' found. If it returns a type other than ParserDimension, DirectCast
                     ' throws.
-                    MyHierarchy = DirectCast(DataSource.Cubes(0).Dimensions.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.ParentDimension.UniqueName), ParserDimension).Hierarchies.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.UniqueName)
+                    MyHierarchy = FindFirstCubeHierarchy(MyMember)
                     If MyHierarchy IsNot Nothing Then
 
                         ' Drilldown to
@@ -241,8 +241,8 @@ Partial Public Class AdomdPivotTable
                     MyDrillDownMenuLevel = Nothing
 
                     ' Same lookup as the column branch, and it throws the same way on a
-                    ' missing or differently typed dimension.
-                    MyHierarchy = DirectCast(DataSource.Cubes(0).Dimensions.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.ParentDimension.UniqueName), ParserDimension).Hierarchies.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.UniqueName)
+                    ' differently typed dimension.
+                    MyHierarchy = FindFirstCubeHierarchy(MyMember)
                     If MyHierarchy IsNot Nothing Then
 
                         ' Drilldown to
@@ -387,6 +387,14 @@ Partial Public Class AdomdPivotTable
         Me.PopupMenu.Show(PointToScreen(New Point(e.X, e.Y)))
 
     End Sub
+
+    Private Function FindFirstCubeHierarchy(ByVal MyMember As Microsoft.AnalysisServices.AdomdClient.Member) As ParserHierarchy
+        Dim MyDimension As ParserDimension = DirectCast(DataSource.Cubes(0).Dimensions.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.ParentDimension.UniqueName), ParserDimension)
+        If MyDimension Is Nothing Then
+            Return Nothing
+        End If
+        Return MyDimension.Hierarchies.FindByUniqueName(MyMember.ParentLevel.ParentHierarchy.UniqueName)
+    End Function
 #End Region
 
 #End Region
