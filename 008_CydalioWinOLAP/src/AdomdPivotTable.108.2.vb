@@ -126,7 +126,7 @@ Partial Public Class AdomdPivotTable
             MyMouseCol2 = -1
             Select Case MyPivotAxisIndex
                 Case PivotAxisIndex.ColumnHeader
-                    If PivotLayout.Axes IsNot Nothing Then
+                    If PivotLayout IsNot Nothing AndAlso PivotLayout.Axes IsNot Nothing Then
                         If PivotLayout.Axes.Count > 1 Then
                             ' Drill-down elements are only looked up when the axis nests more than
                             ' one hierarchy. With a single hierarchy, MyElements stays Nothing.
@@ -137,7 +137,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
                 Case PivotAxisIndex.RowHeader
-                    If PivotLayout.Axes IsNot Nothing Then
+                    If PivotLayout IsNot Nothing AndAlso PivotLayout.Axes IsNot Nothing Then
                         If PivotLayout.Axes.Count > 1 Then
                             If PivotLayout.Axes(1).Hierarchies.Count > 1 Then
                                 MyElements = GetDrillDownElements_Row(MyMouseRow, False)
@@ -196,7 +196,7 @@ Partial Public Class AdomdPivotTable
         If MyPivotAxisIndex <> PivotAxisIndex.None Then
             Select Case MyPivotAxisIndex
                 Case PivotAxisIndex.ColumnHeader
-                    If PivotLayout.Axes IsNot Nothing Then
+                    If PivotLayout IsNot Nothing AndAlso PivotLayout.Axes IsNot Nothing Then
                         If PivotLayout.Axes.Count > 1 Then
                             ' On the column axis, Move to Filter needs at least two axes and more
                             ' than one hierarchy, so the axis is not left without a hierarchy. On
@@ -213,7 +213,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
                 Case PivotAxisIndex.RowHeader
-                    If PivotLayout.Axes IsNot Nothing Then
+                    If PivotLayout IsNot Nothing AndAlso PivotLayout.Axes IsNot Nothing Then
                         If PivotLayout.Axes(1).Hierarchies.Count > 0 Then
                             If PopupMenu.Items.Count > 0 Then
                                 PopupMenu.Items.Add(New Windows.Forms.ToolStripSeparator())
