@@ -62,7 +62,7 @@ Partial Public Class AdomdPivotTable
                     ColumnDatabarSet = MySourceMeasure.DataBar
                     If ColumnDatabarSet Is Nothing Then Continue For
 
-                    Databar = ColumnDatabarSet.Databars(0)
+                    Databar = Nothing
                     ColumnDatabarSet.IconSetApplies = IconSetAppliesEnum.Selection
 
                     If Databar Is Nothing Then
@@ -111,7 +111,7 @@ Partial Public Class AdomdPivotTable
                     SeriesDatabar = MySourceMeasure.DataBar
                     If SeriesDatabar Is Nothing Then Continue For
 
-                    CurrentDatabarHolder = SeriesDatabar.Databars(0)
+                    CurrentDatabarHolder = Nothing
                     SeriesDatabar.IconSetApplies = IconSetAppliesEnum.Selection
 
                     If CurrentDatabarHolder Is Nothing Then
