@@ -184,23 +184,44 @@ Partial Public Class AdomdPivotTable
             If mCellRectangle.IsEmpty Then Exit Sub
             If mCellStyle Is Nothing Then Exit Sub
 
-            ' The box is 16x16 and centred vertically in the cell. For example, Top 100 and Height
-            ' 20 give Y = 10 + 100 - 8 = 102. CInt rounds halves to even, so Height 21 gives 10,
-            ' not 11.
+            ' The box is 16x16; with a centre alignment it is centred vertically in the cell. For
+            ' example, Top 100 and Height 20 give Y = 10 + 100 - 8 = 102. CInt rounds halves to
+            ' even, so Height 21 gives 10, not 11.
             mImageRectangle.Width = 16
             mImageRectangle.Height = 16
 
-            ' Only LeftCenter and RightCenter place the box. Every other image alignment leaves it
-            ' at X = 0, Y = 0, so a click inside that small top-left area can still count as a box
-            ' hit.
+            ' The image alignment places the box in the cell. Scaled, stretched, tiled or hidden
+            ' images leave no box, so the click counts as a member selection.
             Select Case mCellStyle.ImageAlign
                 Case ImageAlignEnum.LeftCenter
                     mImageRectangle.Y = CInt(mCellRectangle.Height / 2) + mCellRectangle.Top - 8
                     mImageRectangle.X = mCellRectangle.Left
-                Case ImageAlignEnum.LeftBottom, ImageAlignEnum.CenterTop, ImageAlignEnum.CenterCenter, ImageAlignEnum.CenterBottom, ImageAlignEnum.RightTop
+                Case ImageAlignEnum.LeftTop
+                    mImageRectangle.Y = mCellRectangle.Top
+                    mImageRectangle.X = mCellRectangle.Left
+                Case ImageAlignEnum.LeftBottom
+                    mImageRectangle.Y = mCellRectangle.Bottom - 16
+                    mImageRectangle.X = mCellRectangle.Left
+                Case ImageAlignEnum.CenterTop
+                    mImageRectangle.Y = mCellRectangle.Top
+                    mImageRectangle.X = CInt(mCellRectangle.Width / 2) + mCellRectangle.Left - 8
+                Case ImageAlignEnum.CenterCenter
+                    mImageRectangle.Y = CInt(mCellRectangle.Height / 2) + mCellRectangle.Top - 8
+                    mImageRectangle.X = CInt(mCellRectangle.Width / 2) + mCellRectangle.Left - 8
+                Case ImageAlignEnum.CenterBottom
+                    mImageRectangle.Y = mCellRectangle.Bottom - 16
+                    mImageRectangle.X = CInt(mCellRectangle.Width / 2) + mCellRectangle.Left - 8
+                Case ImageAlignEnum.RightTop
+                    mImageRectangle.Y = mCellRectangle.Top
+                    mImageRectangle.X = mCellRectangle.Right - 16
                 Case ImageAlignEnum.RightCenter
                     mImageRectangle.Y = CInt(mCellRectangle.Height / 2) + mCellRectangle.Top - 8
                     mImageRectangle.X = mCellRectangle.Right - 16
+                Case ImageAlignEnum.RightBottom
+                    mImageRectangle.Y = mCellRectangle.Bottom - 16
+                    mImageRectangle.X = mCellRectangle.Right - 16
+                Case Else
+                    mImageRectangle = Rectangle.Empty
             End Select
         End If
 
@@ -218,7 +239,7 @@ Partial Public Class AdomdPivotTable
                 Case PivotTableDrillTypeEnum.Up
                     If mObject Is Nothing Then Exit Sub
 
-                    If mObject.GetType() Is GetType(PivotMember) Then
+                    If mObject.GetType() Is GetType(PivotMember) OrElse mObject.GetType() Is GetType(Microsoft.AnalysisServices.AdomdClient.Member) Then
                         UsePanel(PivotTableOperations.PivotMemberDrillup, mObject)
                     End If
             End Select
