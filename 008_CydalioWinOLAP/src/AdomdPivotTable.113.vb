@@ -730,7 +730,7 @@ Partial Public Class AdomdPivotTable
                                             ' row with no values keeps its previous style.
                                             If count <= 0 Then Continue For
                                             Dim spd As New SparkLineData()
-                                            spd.UniqueName = "Left"
+                                            spd.UniqueName = "Right"
                                             spd.Resize(count)
                                             Dim values As Array = spd.Data
                                             Dim index As Integer = 0
