@@ -130,7 +130,7 @@ Partial Public Class AdomdPivotTable
             ' A note is tried first. If one is shown, Exit Sub skips the StaticCell tooltip after
             ' the Select.
             Case oblnCell.GetType() Is GetType(StaticCell)
-                If Not Me.StaticPivot.Notes Is Nothing Then
+                If Not Me.StaticPivot Is Nothing AndAlso Not Me.StaticPivot.Notes Is Nothing Then
                     If Me.StaticPivot.Notes.Count > 0 Then
                         mNote = CType(Me.CreateCellNote(), CellNote)
                         If Not mNote Is Nothing Then
