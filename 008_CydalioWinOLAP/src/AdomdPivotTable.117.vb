@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
         'perform the cubeObj
         OnPropertyChanged(Me, PivotTableEvents.BeforeExecute, Nothing)
         ' Every exception is swallowed here, so AfterExecute is still raised after a failure;
-        ' the Exit Sub lines inside this block leave before it is raised.
+        ' the Exit Sub lines inside this block also raise it, through the Finally block.
         Try
 
             'get static data set
@@ -181,8 +181,9 @@ Partial Public Class AdomdPivotTable
             Next
 
         Catch ex As Exception
+        Finally
+            OnPropertyChanged(Me, PivotTableEvents.AfterExecute, Nothing) 'perform the cubeObj
         End Try
-        OnPropertyChanged(Me, PivotTableEvents.AfterExecute, Nothing) 'perform the cubeObj
 
     End Sub
 
