@@ -78,13 +78,13 @@ Partial Public Class AdomdPivotTable
 
         ' Captions reuse the base sort texts plus a suffix, so changing Sort_AZ and the others
         ' also changes these labels.
-        Dim mnuSortByValueAscAsc As New ToolStripMenuItem(Me.Sort_AZ + " (Z to A)")
+        Dim mnuSortByValueAscAsc As New ToolStripMenuItem(Me.Sort_AZ + " (A to Z)")
         mnuSortByValueAscAsc.Tag = CVSortEnum.SortByValueAscAsc
-        Dim mnuSortByValueAscDesc As New ToolStripMenuItem(Me.Sort_ZA + " (A to Z)")
+        Dim mnuSortByValueAscDesc As New ToolStripMenuItem(Me.Sort_AZ + " (Z to A)")
         mnuSortByValueAscDesc.Tag = CVSortEnum.SortByValueAscDesc
-        Dim mnuSortByValueDescAsc As New ToolStripMenuItem(Me.SortByValue_AZ + " (Z to A)")
+        Dim mnuSortByValueDescAsc As New ToolStripMenuItem(Me.Sort_ZA + " (A to Z)")
         mnuSortByValueDescAsc.Tag = CVSortEnum.SortByValueDescAsc
-        Dim mnuSortByValueDescDesc As New ToolStripMenuItem(Me.SortByValue_ZA + " (A to Z)")
+        Dim mnuSortByValueDescDesc As New ToolStripMenuItem(Me.Sort_ZA + " (Z to A)")
         mnuSortByValueDescDesc.Tag = CVSortEnum.SortByValueDescDesc
 
 
