@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
                 For r As Integer = 0 To m_grTopLeft.Rows.Count - 1
 
                     'xoa cac dong rong grTopLeft
-                    If m_grTopLeft.Cols(0).TextAlign And ColTypeEnum.RowAxis_IsMeasureCaption Then
+                    If m_grTopLeft.Cols(c).TextAlign And ColTypeEnum.RowAxis_IsMeasureCaption Then
                         Continue For
                     End If
 
