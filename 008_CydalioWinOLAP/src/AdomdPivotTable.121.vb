@@ -67,7 +67,7 @@ Partial Public Class AdomdPivotTable
                 mshObj.CP = pnObj.Hierarchy.Caption
                 mshObj.DN = pnObj.Hierarchy.Dimension.UniqueName
                 mshObj.UN = pnObj.UniqueName
-                tempObj = New StaticEmptyArea
+                tempObj = mshObj
             Case (MyObject.GetType() Is GetType(PivotLevel))
                 mslObj1 = New StaticLevel
                 mslObj1.CP = CType(MyObject, PivotLevel).Level.Caption
