@@ -67,6 +67,7 @@ Partial Public Class AdomdPivotTable
             _XMLString = _StrBuilder.ToString
         Catch ex As Exception
             _XMLString = String.Empty
+            Throw
         End Try
         Return _XMLString
     End Function
