@@ -12,6 +12,7 @@ Partial Public Class AdomdPivotTable
         Dim myItem As CalculatedRowCol
         Dim mySparkline As SparklineInfo
         Dim isValid As Boolean
+        Dim myCopiedTypes As New System.Collections.Generic.List(Of CalculatedRowColType)
 
         ' Any ReferenceMode other than Data or SmartTable matches no Case, so Nothing is returned
         ' to the caller.
@@ -86,9 +87,11 @@ Partial Public Class AdomdPivotTable
                             ' Only the formula type carries over; the new item always gets 0 as
                             ' its first argument, whatever the source item held.
                             myTable.CalculatedRowCols.Add(New CalculatedRowCol(0, myItem.Formula))
-                            ' Each sparkline type of calculated item brings across every source
-                            ' sparkline with the matching position, so the target's sparklines
-                            ' follow its calculated items.
+                            ' The first calculated item of each sparkline type brings across every
+                            ' source sparkline with the matching position, so the target's
+                            ' sparklines follow its calculated items.
+                            If myCopiedTypes.Contains(myItem.Formula) Then Continue For
+                            myCopiedTypes.Add(myItem.Formula)
                             Select Case myItem.Formula
                                 Case CalculatedRowColType.SparklineColumn
                                     For Each mySparkline In MySource.Sparklines
