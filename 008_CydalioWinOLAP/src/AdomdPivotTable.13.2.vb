@@ -65,6 +65,8 @@ Partial Public Class AdomdPivotTable
 
         Catch ex As Exception
 
+            Exit Sub
+
         End Try
 
 
@@ -148,7 +150,7 @@ Partial Public Class AdomdPivotTable
 
                     End If
 
-                    Columns.Fixed = 1
+                    Columns.Fixed = c
 
                 Catch ex As Exception
 
