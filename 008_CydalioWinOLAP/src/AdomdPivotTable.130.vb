@@ -154,10 +154,10 @@ Partial Public Class AdomdPivotTable
                 e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
             End If
 
-            ' The cell is drawn again in full before the arrow, so the arrow always sits on
+            ' The content is drawn again before the arrow, so the arrow always sits on
             ' top of the content.
             If Me.IsDrillDownCell(e.Row, e.Col) Then
-                e.DrawCell()
+                e.DrawCell(DrawCellFlags.Content)
                 Dim punkt31 As Point = New Point(e.Bounds.Right - 10, e.Bounds.Y + CInt(e.Bounds.Height / 2) - 4)
                 Dim punkt32 As Point = New Point(e.Bounds.Right - 2, e.Bounds.Y + CInt(e.Bounds.Height / 2) - 4)
                 Dim punkt33 As Point = New Point(e.Bounds.Right - 6, e.Bounds.Y + CInt(e.Bounds.Height / 2) + 4)
@@ -209,9 +209,9 @@ Partial Public Class AdomdPivotTable
                 ' becomes (1,1,98,18) and then (2,2,96,16), so the first fill shows only as a
                 ' 1 px ring inside the border.
                 plonimRect.Inflate(-1, -1)
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientInactiveCaption), plonimRect)
+                e.Graphics.FillRectangle(SystemBrushes.GradientInactiveCaption, plonimRect)
                 plonimRect.Inflate(-1, -1)
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRect)
+                e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRect)
                 e.DrawCell(DrawCellFlags.Content)
 
             Else
@@ -225,18 +225,18 @@ Partial Public Class AdomdPivotTable
                         e.Style.Border.Color = SystemColors.ControlDark
                         e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
                         plonimRectMember.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientInactiveCaption), plonimRectMember)
+                        e.Graphics.FillRectangle(SystemBrushes.GradientInactiveCaption, plonimRectMember)
                         plonimRectMember.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRectMember)
+                        e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRectMember)
                         e.DrawCell(DrawCellFlags.Content)
 
                     Case Me.GetCube(e.Row, e.Col).GetType Is GetType(Microsoft.AnalysisServices.AdomdClient.Cell)
                         Dim plonimRectCell As Rectangle = e.Bounds
                         e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
                         plonimRectCell.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRectCell)
+                        e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRectCell)
                         plonimRectCell.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientActiveCaption), plonimRectCell)
+                        e.Graphics.FillRectangle(SystemBrushes.GradientActiveCaption, plonimRectCell)
                         e.DrawCell(DrawCellFlags.Content)
 
                     ' A Dimension gets no drawing here, yet Handled is still set below, so
@@ -249,9 +249,9 @@ Partial Public Class AdomdPivotTable
                         e.Style.Border.Color = SystemColors.ControlDark
                         e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
                         plonimRectHierarchy.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientInactiveCaption), plonimRectHierarchy)
+                        e.Graphics.FillRectangle(SystemBrushes.GradientInactiveCaption, plonimRectHierarchy)
                         plonimRectHierarchy.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRectHierarchy)
+                        e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRectHierarchy)
                         e.DrawCell(DrawCellFlags.Content)
 
                     Case Me.GetCube(e.Row, e.Col).GetType Is GetType(Cydalio.Connectors.Olap.Level)
@@ -259,9 +259,9 @@ Partial Public Class AdomdPivotTable
                         e.Style.Border.Color = SystemColors.ControlDark
                         e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
                         plonimRectLevel.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientInactiveCaption), plonimRectLevel)
+                        e.Graphics.FillRectangle(SystemBrushes.GradientInactiveCaption, plonimRectLevel)
                         plonimRectLevel.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRectLevel)
+                        e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRectLevel)
                         e.DrawCell(DrawCellFlags.Content)
 
                     Case Me.GetCube(e.Row, e.Col).GetType Is GetType(Cydalio.Olap.Data.PivotMember)
@@ -269,9 +269,9 @@ Partial Public Class AdomdPivotTable
                         e.Style.Border.Color = SystemColors.ControlDark
                         e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
                         plonimRectPivotMember.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.GradientInactiveCaption), plonimRectPivotMember)
+                        e.Graphics.FillRectangle(SystemBrushes.GradientInactiveCaption, plonimRectPivotMember)
                         plonimRectPivotMember.Inflate(-1, -1)
-                        e.Graphics.FillRectangle(New SolidBrush(SystemColors.ActiveBorder), plonimRectPivotMember)
+                        e.Graphics.FillRectangle(SystemBrushes.ActiveBorder, plonimRectPivotMember)
                         e.DrawCell(DrawCellFlags.Content)
 
                 End Select
