@@ -58,11 +58,15 @@ Partial Public Class AdomdPivotTable
                                 ' The bar is inset 2 px on each side, so a 25 px bar becomes 21 px
                                 ' wide and 4 px shorter.
                                 myRect.Inflate(-2, -2)
-                                e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myHeaderDataBar.BorderColor), myRect)
+                                Using myBrush As New System.Drawing.SolidBrush(myHeaderDataBar.BorderColor)
+                                    e.Graphics.FillRectangle(myBrush, myRect)
+                                End Using
                                 ' The fill is drawn 1 px inside the border fill, so only a 1 px
                                 ' border ring stays visible. The border must be drawn first.
                                 myRect.Inflate(-1, -1)
-                                e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myHeaderDataBar.Color), myRect)
+                                Using myBrush As New System.Drawing.SolidBrush(myHeaderDataBar.Color)
+                                    e.Graphics.FillRectangle(myBrush, myRect)
+                                End Using
                             End If
                         End If
                     End If
@@ -76,9 +80,13 @@ Partial Public Class AdomdPivotTable
                             myPropertyRect = e.Bounds
                             myPropertyRect.Width = CInt(Int(Cols(e.Col).Width * CDbl(myPropertyValue) / myPropertyMax))
                             myPropertyRect.Inflate(-2, -2)
-                            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myHeaderDataBar.BorderColor), myPropertyRect)
+                            Using myBrush As New System.Drawing.SolidBrush(myHeaderDataBar.BorderColor)
+                                e.Graphics.FillRectangle(myBrush, myPropertyRect)
+                            End Using
                             myPropertyRect.Inflate(-1, -1)
-                            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myHeaderDataBar.Color), myPropertyRect)
+                            Using myBrush As New System.Drawing.SolidBrush(myHeaderDataBar.Color)
+                                e.Graphics.FillRectangle(myBrush, myPropertyRect)
+                            End Using
                         End If
                     End If
                 End If
@@ -103,9 +111,13 @@ Partial Public Class AdomdPivotTable
                                 myDataRect = e.Bounds
                                 myDataRect.Width = CInt(Int(Cols(e.Col).Width * CDbl(myDataValue) / myDataMax))
                                 myDataRect.Inflate(-2, -2)
-                                e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myPropertyMember.BorderColor), myDataRect)
+                                Using myBrush As New System.Drawing.SolidBrush(myPropertyMember.BorderColor)
+                                    e.Graphics.FillRectangle(myBrush, myDataRect)
+                                End Using
                                 myDataRect.Inflate(-1, -1)
-                                e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myPropertyMember.Color), myDataRect)
+                                Using myBrush As New System.Drawing.SolidBrush(myPropertyMember.Color)
+                                    e.Graphics.FillRectangle(myBrush, myDataRect)
+                                End Using
                             End If
                         End If
                     End If
@@ -117,9 +129,13 @@ Partial Public Class AdomdPivotTable
                             myDataCellRect = e.Bounds
                             myDataCellRect.Width = CInt(Int(Cols(e.Col).Width * CDbl(myDataCell) / myDataTotalMax))
                             myDataCellRect.Inflate(-2, -2)
-                            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myPropertyMember.BorderColor), myDataCellRect)
+                            Using myBrush As New System.Drawing.SolidBrush(myPropertyMember.BorderColor)
+                                e.Graphics.FillRectangle(myBrush, myDataCellRect)
+                            End Using
                             myDataCellRect.Inflate(-1, -1)
-                            e.Graphics.FillRectangle(New System.Drawing.SolidBrush(myPropertyMember.Color), myDataCellRect)
+                            Using myBrush As New System.Drawing.SolidBrush(myPropertyMember.Color)
+                                e.Graphics.FillRectangle(myBrush, myDataCellRect)
+                            End Using
                         End If
                     End If
                 End If
