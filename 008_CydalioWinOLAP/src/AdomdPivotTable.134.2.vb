@@ -31,6 +31,9 @@ Partial Public Class AdomdPivotTable
                         Select Case MyIndex
                             Case Cydalio.Olap.Data.PivotAxisIndex.Slicer
                                 MyParserHierarchy = Me.ParserBuilder.FilterAxis.Hierarchies(MyHierarchy.UniqueName)
+                                Me.ParserBuilder.FilterAxis.AddCalculatedMember(MyCalculatedMember.ToLogical, True)
+                                Me.ParserBuilder.FilterAxis.Refresh(MyIndex, False)
+                                MyQuery = mvarParserBuilder.GenerateQuery
                             Case Cydalio.Olap.Data.PivotAxisIndex.Columns
                                 MyParserHierarchy = Me.ParserBuilder.ColumnAxis.Hierarchies(MyHierarchy.UniqueName)
                                 '*****************************
