@@ -186,7 +186,7 @@ Partial Public Class AdomdPivotTable
                         Me.PopupMenu.Items.Add(menuItem)
                     End If
                 Case PivotAxisIndex.Rows
-                    If Me.PivotLayout.Axes IsNot Nothing AndAlso Me.PivotLayout.Axes(1).Levels.Count > 0 Then
+                    If Me.PivotLayout.Axes IsNot Nothing AndAlso Me.PivotLayout.Axes.Count > 1 AndAlso Me.PivotLayout.Axes(1).Levels.Count > 0 Then
                         If Me.PopupMenu.Items.Count > 0 Then
                             Me.PopupMenu.Items.Add(New ToolStripSeparator)
                         End If
