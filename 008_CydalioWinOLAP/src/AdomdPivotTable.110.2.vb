@@ -301,13 +301,13 @@ Partial Public Class AdomdPivotTable
 
                             ' This separator is added only after existing items, so a menu
                             ' never starts with a separator.
-                            If PopupMenu.Items.Count > 0 Then
-                                Call PopupMenu.Items.Add(New ToolStripSeparator)
+                            If MyPopupMenu.Items.Count > 0 Then
+                                Call MyPopupMenu.Items.Add(New ToolStripSeparator)
                             End If
 
                             ExceptionsPopupMenuItem = New ToolStripMenuItem("Exceptions")
                             Call PrepareExceptionsMenus(ExceptionsPopupMenuItem, Cell)
-                            Call PopupMenu.Items.Add(ExceptionsPopupMenuItem)
+                            Call MyPopupMenu.Items.Add(ExceptionsPopupMenuItem)
 
                             ' Actions are looked up by the measure's unique name, at cell
                             ' scope, for every invocation type.
@@ -354,7 +354,7 @@ Partial Public Class AdomdPivotTable
 
                                     Next
 
-                                    Call PopupMenu.Items.Add(DrillThroughActionsPopupMenuItem)
+                                    Call MyPopupMenu.Items.Add(DrillThroughActionsPopupMenuItem)
 
                                 End If
                             End If
@@ -371,7 +371,7 @@ Partial Public Class AdomdPivotTable
 
             ' Note items are added only to a menu that already has entries. An empty menu gets
             ' no note items and is not shown.
-            If PopupMenu.Items.Count > 0 Then
+            If MyPopupMenu.Items.Count > 0 Then
 
                 CellNote = Nothing
 
@@ -398,9 +398,9 @@ Partial Public Class AdomdPivotTable
                         EditCellNotePopupMenuItem.Image = Me.ImageList16.Images(29)
                         RemoveCellNotePopupMenuItem.Image = Me.ImageList16.Images(7)
 
-                        Call PopupMenu.Items.Add(New ToolStripSeparator)
-                        Call PopupMenu.Items.Add(EditCellNotePopupMenuItem)
-                        Call PopupMenu.Items.Add(RemoveCellNotePopupMenuItem)
+                        Call MyPopupMenu.Items.Add(New ToolStripSeparator)
+                        Call MyPopupMenu.Items.Add(EditCellNotePopupMenuItem)
+                        Call MyPopupMenu.Items.Add(RemoveCellNotePopupMenuItem)
 
                     End If
 
@@ -418,8 +418,8 @@ Partial Public Class AdomdPivotTable
                         AddHandler AddCellNotePopupMenuItem.Click, AddressOf OnAddCellNote
                         AddCellNotePopupMenuItem.Image = Me.ImageList16.Images(29)
 
-                        Call PopupMenu.Items.Add(New ToolStripSeparator)
-                        Call PopupMenu.Items.Add(AddCellNotePopupMenuItem)
+                        Call MyPopupMenu.Items.Add(New ToolStripSeparator)
+                        Call MyPopupMenu.Items.Add(AddCellNotePopupMenuItem)
 
                     End If
 
@@ -427,7 +427,7 @@ Partial Public Class AdomdPivotTable
 
                 ' e.X and e.Y are relative to this control, so they are converted to screen
                 ' coordinates before showing.
-                Call PopupMenu.Show(Me.PointToScreen(New System.Drawing.Point(e.X, e.Y)))
+                Call MyPopupMenu.Show(Me.PointToScreen(New System.Drawing.Point(e.X, e.Y)))
 
             End If
 

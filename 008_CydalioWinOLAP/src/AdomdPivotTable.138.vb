@@ -275,8 +275,8 @@ Partial Public Class AdomdPivotTable
         If cell.Coordinate IsNot Nothing AndAlso cell.Coordinate.CubeCommonLocation IsNot Nothing AndAlso cell.Coordinate.Prescription IsNot Nothing Then
             If cell.Measure IsNot Nothing AndAlso cell.Measure.Visible Then
 
-                If PopupMenu.Items.Count > 0 Then
-                    PopupMenu.Items.Add(New ToolStripSeparator())
+                If MyPopupMenu.Items.Count > 0 Then
+                    MyPopupMenu.Items.Add(New ToolStripSeparator())
                 End If
 
                 menuFormat = New ToolStripMenuItem("&Data Formats...")
@@ -319,7 +319,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     Next
 
-                    PopupMenu.Items.Add(menuActions)
+                    MyPopupMenu.Items.Add(menuActions)
                 End If
             End If
         End If
@@ -327,7 +327,7 @@ Partial Public Class AdomdPivotTable
 
         ' When the menu is still empty, no note entry is offered and nothing is shown.
         If MyShowPopupMenu Then
-            If PopupMenu.Items.Count > 0 Then
+            If MyPopupMenu.Items.Count > 0 Then
                 CellNote = Nothing
 
                 ' An existing note gets Edit and Remove entries that share the same note object
@@ -351,9 +351,9 @@ Partial Public Class AdomdPivotTable
                         menuEditNote.Image = Me.ImageList.Images(29)
                         menuRemoveNote.Image = Me.ImageList.Images(7)
 
-                        PopupMenu.Items.Add(New ToolStripSeparator())
-                        PopupMenu.Items.Add(menuEditNote)
-                        PopupMenu.Items.Add(menuRemoveNote)
+                        MyPopupMenu.Items.Add(New ToolStripSeparator())
+                        MyPopupMenu.Items.Add(menuEditNote)
+                        MyPopupMenu.Items.Add(menuRemoveNote)
                     End If
                 Else
                     menuAddNote = New ToolStripMenuItem("Add Cell note...")
@@ -366,14 +366,14 @@ Partial Public Class AdomdPivotTable
                         AddHandler menuAddNote.Click, AddressOf OnAddCellNote
                         menuAddNote.Image = Me.ImageList.Images(29)
 
-                        PopupMenu.Items.Add(New ToolStripSeparator())
-                        PopupMenu.Items.Add(menuAddNote)
+                        MyPopupMenu.Items.Add(New ToolStripSeparator())
+                        MyPopupMenu.Items.Add(menuAddNote)
                     End If
                 End If
 
                 ' e.X and e.Y are relative to this control, so they are converted to screen
                 ' coordinates for Show.
-                PopupMenu.Show(Me.PointToScreen(New Point(e.X, e.Y)))
+                MyPopupMenu.Show(Me.PointToScreen(New Point(e.X, e.Y)))
             End If
         End If
 
