@@ -107,6 +107,7 @@ Partial Public Class AdomdPivotTable
                             ' The first true flag wins, so Measures beats Time and Time beats
                             ' ParentChild.
                             Select Case True
+                                Case rowHierarchy Is Nothing
                                 Case rowHierarchy.IsMeasures
                                     Me.SetCellImage(Me.FixedRowCount - 1, c, Me.ImageList.Images(54))
                                 Case rowHierarchy.IsTime
@@ -127,6 +128,7 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(fr - 1, c, FixedRowHeaderStyle)
                             Me.SetData(Me.FixedRowCount - 1, c, " " & levelCaption & " ")
                             Select Case True
+                                Case levelHierarchy Is Nothing
                                 Case levelHierarchy.IsMeasures
                                     Me.SetCellImage(Me.FixedRowCount - 1, c, Me.ImageList.Images(54))
                                 Case levelHierarchy.IsTime
