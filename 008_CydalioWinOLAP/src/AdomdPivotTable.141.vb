@@ -82,11 +82,11 @@ Partial Public Class AdomdPivotTable
                         vals.SetValue(0, rowPos, colPos)
                         t = IsNumeric(selectedValObject)
                         If t Then
-                            ' Values below -1E+308 are stored as 0, and values above 1E+308
+                            ' Values below -1E+308 are stored as -1E+308, and values above 1E+308
                             ' are stored as 1E+308.
                             ValueOnly = CDbl(selectedValObject) < -1.0E+308
                             If ValueOnly Then
-                                vals.SetValue(0, rowPos, colPos)
+                                vals.SetValue(-1.0E+308, rowPos, colPos)
                             Else
                                 ValueOnly = CDbl(selectedValObject) > 1.0E+308
                                 If ValueOnly Then
