@@ -45,6 +45,7 @@ Partial Public Class AdomdPivotTable
             End If
           End If
         Next
+      End If
         If RowLevelCount > 0 Then
           For RowIndex = 0 To RowLevelCount - 1
             If GetCellMember(MyRow, RowIndex) Is Nothing = False Then
@@ -57,7 +58,6 @@ Partial Public Class AdomdPivotTable
             End If
           Next
         End If
-      End If
     Catch ex As Exception
     End Try
   End Sub
@@ -100,6 +100,7 @@ Partial Public Class AdomdPivotTable
             End If
           End If
         Next
+      End If
         If RowLevelCount > 0 Then
           For RowIndex = 0 To RowLevelCount - 1
             ' Row headers sit in header column RowIndex of this row.
@@ -119,7 +120,6 @@ Partial Public Class AdomdPivotTable
             End If
           Next
         End If
-      End If
     Catch ex As Exception
     End Try
     Return MyCellValues
