@@ -118,6 +118,10 @@ Partial Public Class AdomdPivotTable
             MyParentMenu.DropDownItems.Add(bSortZAMenu)
             MyParentMenu.DropDownItems.Add(bSortAZMenu)
             MyParentMenu.DropDownItems.Add(New ToolStripSeparator)
+            MyParentMenu.DropDownItems.Add(mySortZAMenu)
+            MyParentMenu.DropDownItems.Add(mySortAZMenu)
+            MyParentMenu.DropDownItems.Add(uSortZAMenu)
+            MyParentMenu.DropDownItems.Add(uSortAZMenu)
         End If
         ' Recorded only when the menus were built; the early returns above leave mvarSortIndex
         ' unchanged.
