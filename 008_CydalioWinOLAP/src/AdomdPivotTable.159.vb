@@ -845,9 +845,9 @@ Partial Public Class AdomdPivotTable
                     ' C, and B goes in at 0, giving B, A, C. Moved down, B goes in at 2, giving A,
                     ' C, B.
                     If MyOperation = PivotTableOperations.MoveHierarchyUp Then
-                        newOrder.Insert(position - 1, movedHierarchy.UniqueName)
+                        newOrder.Insert(Math.Max(position - 1, 0), movedHierarchy.UniqueName)
                     ElseIf MyOperation = PivotTableOperations.MoveHierarchyDown Then
-                        newOrder.Insert(position + 1, movedHierarchy.UniqueName)
+                        newOrder.Insert(Math.Min(position + 1, newOrder.Count), movedHierarchy.UniqueName)
                     End If
                     ' The axis is reordered only when the new order has as many names as the
                     ' current one. Otherwise the axis is left as it is and no query runs.
