@@ -50,7 +50,7 @@ Partial Public Class AdomdPivotTable
 
                     ' The measures member sits on whichever axis the layout does not put rows
                     ' on. It is looked up there and kept out of the header members.
-                    If Me.PivotLayout.RowsAxisIndex = PivotAxisIndex.Rows Then
+                    If Me.PivotLayout.RowsAxisIndex <> PivotAxisIndex.Rows Then
                         Dim pivotMeasure As PivotMeasure
                         For RowIndex = 0 To RowTuples.Count - 1
 
@@ -304,7 +304,9 @@ Partial Public Class AdomdPivotTable
                             Me.SetCellStyle(RowIndex, ColumnIndex, rowMeasureStyle)
                             ' The cell's user data is the ADOMD cell ordinal, not the value
                             ' shown.
-                            Me.SetUserData(RowIndex, ColumnIndex, rowMeasureItem.Cell.Ordinal)
+                            If rowMeasureItem.Cell IsNot Nothing Then
+                                Me.SetUserData(RowIndex, ColumnIndex, rowMeasureItem.Cell.Ordinal)
+                            End If
                         Next
                         RowIndex = RowIndex + 1
                     Next
