@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
             MyAdomdCell = CType(MyObject, Microsoft.AnalysisServices.AdomdClient.Cell)
 
             If MyAdomdCell IsNot Nothing AndAlso MyAdomdCell.CellProperties IsNot Nothing Then
-                MyFormatString = MyAdomdCell.FormatString
+                MyFormatString = MyAdomdCell.FormattedValue
             End If
 
         ElseIf MyObject.GetType Is GetType(StaticCell) Then

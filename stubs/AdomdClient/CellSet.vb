@@ -189,12 +189,6 @@ Namespace Microsoft.AnalysisServices.AdomdClient
             mCoordinates = If(coordinates, New Member() {})
         End Sub
 
-        Public ReadOnly Property FormatString As String
-            Get
-                Return mFormatString
-            End Get
-        End Property
-
         ''' <summary>The innermost member of the cell's coordinates that is not a measure; Nothing when
         ''' the cell has none.</summary>
         Public ReadOnly Property Member As Member
