@@ -327,9 +327,9 @@ Partial Public Class AdomdPivotTable
 
                     End Select
 
-                    ' A member on the row axis never sets oHirarchy, so the loop ends at the first
-                    ' such member after writing text 55.
-                    If oHirarchy Is Nothing Then
+                    ' A member on the row axis never sets oHirarchy and is skipped. Any other member
+                    ' without a hierarchy ends the loop after writing text 55.
+                    If oHirarchy Is Nothing AndAlso oCol.AxisIndex <> Cydalio.Olap.Data.PivotAxisIndex.Row Then
                         Me.ApplyStyle(lCol, lCount, MsgBox.GetFrameWorkText(55))
                         Exit For
                     End If
@@ -364,13 +364,17 @@ Partial Public Class AdomdPivotTable
 
                     'Loop through the headers for the rows
 
+                    Dim lMember As Integer = -1
+
                     For Each oRow As RangeRowMember In oRangeRows(0)
+
+                        lMember += 1
 
                         If oRow.AxisIndex <> Cydalio.Olap.Data.PivotAxisIndex.Row Then
 
                             lCount += 1
 
-                            Me.ApplyStyle(lCol, lCount, oRowRange.Item(lCount).LevelName)
+                            Me.ApplyStyle(lCol, lCount, oRowRange.Item(lMember).LevelName)
 
                         End If
 
