@@ -54,7 +54,7 @@ Partial Public Class AdomdPivotTable
             Dim i2 As Integer
             For i2 = ColumnHeadingOffset To CInt(_PivotView.ColumnHeaderIndex) - 1 'we can find out the unique tuples by finding data offset.
                 If _PivotView.ColumnHeaderValue(i2)(_PivotView.ColumnHeaderIndex - 1).IsMeasure Then 'we do tuples until such time as we find no more measures?
-                    For i As Integer = DataRowOffset To _PivotView.RowHeaderValue.Count - 1
+                    For i As Integer = DataRowOffset To DataRowOffset + Count - 1
 
                         Avg = CType(Me.Value(i, i2), PivotMeasure)
 
