@@ -210,7 +210,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                             End If
 
                             ' Status and Trend
-                            If mvarMeasure IsNot Nothing AndAlso mvarMeasure.KPI IsNot Nothing AndAlso mvarCcell.Value IsNot Nothing AndAlso Me.Styles(mvarMeasure.Name) IsNot Nothing Then
+                            If mvarMeasure IsNot Nothing AndAlso mvarMeasure.KPI IsNot Nothing AndAlso mvarCcell IsNot Nothing AndAlso mvarCcell.Value IsNot Nothing AndAlso Me.Styles(mvarMeasure.Name) IsNot Nothing Then
 
                                 ' The 32-pixel icons are used whenever that list exists.
                                 ' Otherwise the 16-pixel list is used.
