@@ -198,11 +198,13 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
 
 		myPivotStyle = Me.PivotStyles.Item(myStyle.BuildString())
 		If myPivotStyle IsNot Nothing Then
+			Me.PivotGrid.Styles.Remove(myStyle)
 			Return Me.PivotGrid.Styles(myPivotStyle.id)
 		End If
 
 		myPivotStyle = Me.CellPivotStyles.Item(myStyle.BuildString())
 		If myPivotStyle IsNot Nothing Then
+			Me.PivotGrid.Styles.Remove(myStyle)
 			Return Me.PivotGrid.Styles(myPivotStyle.id)
 		End If
 
