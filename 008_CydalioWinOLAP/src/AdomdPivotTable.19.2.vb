@@ -62,7 +62,7 @@ Partial Public Class AdomdPivotTable
                 Case 0
                     ' With no axes, one "Error" cell is written at the next free row.
                     SetGridCellValue(NextFreeRow, ColHeaderRowCount, "Error")
-                    SetCellStyle(row, col, cellDisError)
+                    SetCellStyle(NextFreeRow, ColHeaderRowCount, cellDisError)
 
                 Case 1
 
