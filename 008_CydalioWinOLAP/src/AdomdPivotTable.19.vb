@@ -130,11 +130,10 @@ Partial Public Class AdomdPivotTable
                         End If
 
                         mvarIndex = mvarIndex + 1
+                        ' The column moves once per measure, so each measure of one VC-attribute
+                        ' reads its own column.
+                        mvarColumnIndex = mvarColumnIndex + 1
                     Next
-
-                    ' The column moves once per VC-attribute, not once per measure, so all
-                    ' measures of one VC-attribute read the same column.
-                    mvarColumnIndex = mvarColumnIndex + 1
                 Next
                 '// An empty column to break the V-Attribute block
                 mvarIndex = mvarIndex + 1
@@ -144,6 +143,7 @@ Partial Public Class AdomdPivotTable
             Next
 
             mvarAAttr = mvarAAttr + 1
+            mvarRowIndex = mvarRowIndex + 1
 
         Next
 
