@@ -47,7 +47,7 @@ Partial Public Class AdomdPivotTable
 
                     ColStatic = CType(Me(MyRow, Col), StaticMember)
 
-                    If Not String.IsNullOrEmpty(ColStatic.UN) AndAlso ColStatic.UN.Equals("[Measures]") Then
+                    If Not String.IsNullOrEmpty(ColStatic.UN) AndAlso Not ColStatic.UN.Equals("[Measures]") Then
 
                         ReturnValue.Add(ColStatic.CP)
 
