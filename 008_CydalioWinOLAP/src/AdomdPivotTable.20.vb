@@ -19,12 +19,12 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
         Dim row As Integer
         Try
 
-            ' Scanning starts at these offsets. For example, with ColumnOffset 2 and three grid
+            ' Scanning starts at these offsets. For example, with ColumnOffset 2 and five grid
             ' columns, columns 2, 3 and 4 of each row are checked.
             Dim column_start As Integer = Me.ColumnOffset
             Dim row_start As Integer = Me.RowOffset
 
-            Dim format As String = CStr(mvarCellSet)
+            Dim format As String = mvarCellSet.ToString()
             Dim style_normal As CellStyle = CType(Me.Styles("DataStyle"), CellStyle)
             Dim style_error As CellStyle = Nothing
 
@@ -50,13 +50,15 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
             ' rows and columns.
             Select Case mvarCellSet.Axes.Count
                 Case 0
-                    Me.SetString(Me.FixedRows, Me.FixedColumns, "Error")
-                    Me.SetCellStyle(Me.FixedRows, Me.FixedColumns, style_error)
+                    If Me.GetCellValue(Me.FixedRows, Me.FixedColumns) Is Nothing Then
+                        Me.SetString(Me.FixedRows, Me.FixedColumns, "Error")
+                        Me.SetCellStyle(Me.FixedRows, Me.FixedColumns, style_error)
+                    End If
                 Case 1
                     row = row_start
-                    For i As Integer = 0 To (Me.Rows.Count - 1)
+                    For i As Integer = 0 To (Me.Rows.Count - 1 - row_start)
                         col = column_start
-                        For k As Integer = 0 To (Me.Columns.Count - 1)
+                        For k As Integer = 0 To (Me.Columns.Count - 1 - column_start)
                             ' Only Nothing counts as empty, so zero or blank values are left as
                             ' they are.
                             If Me.GetCellValue(row, col) Is Nothing Then
@@ -69,13 +71,13 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                         row = row + 1
                     Next
                 Case 2
-                    Dim measure_count As Integer = Me.Measures.Count
+                    Dim measure_count As Integer = If(Me.Measures Is Nothing, 0, Me.Measures.Count)
                     row = row_start
 
                     If (measure_count = 0) Then
-                        For i As Integer = 0 To (Me.Rows.Count - 1)
+                        For i As Integer = 0 To (Me.Rows.Count - 1 - row_start)
                             col = column_start
-                            For k As Integer = 0 To (Me.Columns.Count - 1)
+                            For k As Integer = 0 To (Me.Columns.Count - 1 - column_start)
                                 If Me.GetCellValue(row, col) Is Nothing Then
                                     Me.SetString(row, col, "Error")
                                     Me.SetCellStyle(row, col, style_error)
@@ -92,9 +94,9 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                         If Not Me.Styles(measure.CaptionUniqueName) Is Nothing Then
                             style_normal = CType(Me.Styles(measure.CaptionUniqueName), CellStyle)
                         End If
-                        For i As Integer = 0 To (Me.Rows.Count - 1)
+                        For i As Integer = 0 To (Me.Rows.Count - 1 - row_start)
                             col = column_start
-                            For k As Integer = 0 To (Me.Columns.Count - 1)
+                            For k As Integer = 0 To (Me.Columns.Count - 1 - column_start)
                                 If Me.GetCellValue(row, col) Is Nothing Then
                                     Me.SetString(row, col, "Error")
                                     Me.SetCellStyle(row, col, style_error)
@@ -105,9 +107,9 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                             row = row + 1
                         Next
                     Else
-                        For i As Integer = 0 To (Me.Rows.Count - 1)
+                        For i As Integer = 0 To (Me.Rows.Count - 1 - row_start)
                             col = column_start
-                            For k As Integer = 0 To (Me.Columns.Count - 1)
+                            For k As Integer = 0 To (Me.Columns.Count - 1 - column_start)
                                 If Me.GetCellValue(row, col) Is Nothing Then
                                     Me.SetString(row, col, "Error")
                                     Me.SetCellStyle(row, col, style_error)
