@@ -73,7 +73,7 @@ Partial Public Class AdomdPivotTable
 
                     ' Measures must be a List(Of PivotMeasure) here; any other type makes the
                     ' cast fail and the Catch clears the headers.
-                    Dim m_NumMeasure As Integer = CType(Measures, System.Collections.Generic.List(Of Cydalio.Olap.Data.PivotMeasure)).Count
+                    Dim m_NumMeasure As Integer = If(Measures Is Nothing, 0, CType(Measures, System.Collections.Generic.List(Of Cydalio.Olap.Data.PivotMeasure)).Count)
 
                     Dim CurrRow As Integer = ColStart
                     ' Without measures no formatting, measure styles, KPI icons or event
@@ -311,9 +311,9 @@ Partial Public Class AdomdPivotTable
                         Next
                     End If
                     ' With event styles active the parent row and column styles are not
-                    ' applied, so they cannot overwrite the event styles. EventMode must be
-                    ' set by this point; a Nothing value throws and reaches the Catch.
-                    If Me.EventMode.IsEnabled Then Exit Sub
+                    ' applied, so they cannot overwrite the event styles. A Nothing
+                    ' EventMode counts as not enabled.
+                    If Not Me.EventMode Is Nothing AndAlso Me.EventMode.IsEnabled Then Exit Sub
                     ' Deals with StyleRows for parents
                     If mvarDataParentStyleRows.Count > 0 Then
                         Dim DataStyleParentRow As C1.Win.C1FlexGrid.CellStyle = Me.Styles("DataStyleParentRow")
@@ -321,7 +321,7 @@ Partial Public Class AdomdPivotTable
                         If DataStyleParentRow Is Nothing Then Exit Sub
                         If RowStart > 0 Then
                             For Each ix As Integer In Me.mvarDataParentStyleRows
-                                For ColIndex As Integer = RowStart To Me.Grid.Rows.Count - 1
+                                For ColIndex As Integer = RowStart To Me.Grid.Cols.Count - 1
                                     SetCellStyle(ix, ColIndex, DataStyleParentRow)
                                 Next
                             Next
