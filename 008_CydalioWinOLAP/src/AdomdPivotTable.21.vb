@@ -321,7 +321,7 @@ Partial Public Class AdomdPivotTable
                     ' With conditional formatting on, all parent-row and parent-column shading is
                     ' skipped, so it cannot overwrite the conditional styles set above. Exit
                     ' Select also ends the method's work for this case.
-                    If Me.ConditionalFormatting.Enabled Then Exit Select
+                    If Not Me.ConditionalFormatting Is Nothing AndAlso Me.ConditionalFormatting.Enabled Then Exit Select
                     If mvarDataParentStyleRows.Count > 0 Then
                         Dim lParentRowStyle As C1.Win.C1FlexGrid.CellStyle = CType(Me.Styles.Item("DataStyleParentRow"), C1.Win.C1FlexGrid.CellStyle)
                         ' A missing parent-row style exits the whole Select, which also skips the
