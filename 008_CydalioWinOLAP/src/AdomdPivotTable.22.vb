@@ -26,7 +26,7 @@ Partial Public Class AdomdPivotTable
                 If Me.CheckHierarchy(hier) = False Then
                     ' If the lookup by unique name returns Nothing, the check on the next line
                     ' skips that hierarchy instead of failing.
-                    Dim hierObj As ParserHierarchy = CType(Me.SolutionObject.OlapReference.Hierarchies(hier.UniqueName), ParserHierarchy)
+                    Dim hierObj As ParserHierarchy = CType(Me.SolutionObject.ParserReference.Hierarchies(hier.UniqueName), ParserHierarchy)
                     If hierObj Is Nothing = False AndAlso hierObj.Properties Is Nothing = False AndAlso hierObj.Properties.Count > 0 Then
                         Dim coll As CVStrings = CType(hierObj.PropertyNames, CVStrings)
                         If coll Is Nothing = False AndAlso coll.Count > 0 Then
