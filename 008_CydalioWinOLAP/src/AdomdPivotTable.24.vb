@@ -56,6 +56,7 @@ Partial Public Class AdomdPivotTable
                     For col As Integer = firstCol To Me.Cols.Count - 1
                         Dim total As Double = 0
                         Dim dataCell As Cell = Nothing
+                        Dim count As Integer = 0
                         Me.SetCellStyle(MyRow, col, dataStyle)
                         ' This range can include MyRow itself. Text that was already written there
                         ' is not a Cell item, so it is skipped and never added into the total.
@@ -70,8 +71,13 @@ Partial Public Class AdomdPivotTable
                                 ' CDbl throws if a Cell holds a value that cannot be converted to
                                 ' Double.
                                 total += CDbl(dataCell.Value)
+                                count += 1
                             End If
                         Next
+
+                        If measure.IsAverage AndAlso count > 0 Then
+                            total = total / count
+                        End If
 
                         If measure IsNot Nothing AndAlso Not String.IsNullOrEmpty(measure.FormatString) Then
                             ' The measure's own format string takes precedence over both default
@@ -166,6 +172,7 @@ Partial Public Class AdomdPivotTable
                     For col As Integer = firstCol To Me.Cols.Count - 1
                         Dim total As Double = 0
                         Dim dataCell As Cell = Nothing
+                        Dim count As Integer = 0
                         Me.SetCellStyle(MyRow, col, dataStyle)
                         ' Data rows above MyRow are never included when the totals row sits above
                         ' the data.
@@ -176,8 +183,13 @@ Partial Public Class AdomdPivotTable
                             End If
                             If dataCell IsNot Nothing AndAlso dataCell.Value IsNot Nothing Then
                                 total += CDbl(dataCell.Value)
+                                count += 1
                             End If
                         Next
+
+                        If measure.IsAverage AndAlso count > 0 Then
+                            total = total / count
+                        End If
 
                         If measure IsNot Nothing AndAlso Not String.IsNullOrEmpty(measure.FormatString) Then
                             Me.Item(MyRow, col) = Format(total, measure.FormatString)
