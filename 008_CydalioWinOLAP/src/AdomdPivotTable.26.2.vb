@@ -71,6 +71,7 @@ Partial Public Class AdomdPivotTable
                     For myColCount As Integer = myColStart To Me.Cols.Count - 1
                         Dim myValue As Double = 0
                         Dim myCell As Microsoft.AnalysisServices.AdomdClient.Cell = Nothing
+                        Dim myCount As Integer = 0
                         ' The total style is set before summing, so the cell is styled even
                         ' when no value is found.
                         SetCellStyle(MyRow, myColCount, myStyleLE)
@@ -91,6 +92,7 @@ Partial Public Class AdomdPivotTable
                                     ' cannot convert raises an exception and stops the whole
                                     ' row.
                                     myValue = myValue + CDbl(myCell.Value)
+                                    myCount = myCount + 1
                                 End If
                             End If
                         Next
@@ -98,7 +100,7 @@ Partial Public Class AdomdPivotTable
                         If myMeas IsNot Nothing AndAlso Not String.IsNullOrEmpty(myMeas.FormatString) Then
                             SetData(MyRow, myColCount, Format(myValue, myMeas.FormatString))
                         ElseIf myMeas.IsPercent Then
-                            SetData(MyRow, myColCount, FormatPercent(myValue, 2, TriState.UseDefault, TriState.False, TriState.True))
+                            SetData(MyRow, myColCount, FormatPercent(If(myCount > 0, myValue / myCount, 0), 2, TriState.UseDefault, TriState.False, TriState.True))
                         Else
                             SetData(MyRow, myColCount, FormatNumber(myValue, 2, TriState.True, TriState.False, TriState.True))
                         End If
@@ -198,6 +200,7 @@ Partial Public Class AdomdPivotTable
                         Dim myValue As Double = 0
                         Dim myCell As Microsoft.AnalysisServices.AdomdClient.Cell = Nothing
                         SetCellStyle(MyRow, myColCount, myStyleLE)
+                        Dim myCount As Integer = 0
                         ' The sum starts right after the totals row. Anything placed below the
                         ' data would be added as well if it holds a Cell.
                         For myRowCount As Integer = MyRow + 1 To Me.Rows.Count - 1
@@ -210,13 +213,14 @@ Partial Public Class AdomdPivotTable
                             If myCell IsNot Nothing Then
                                 If myCell.Value IsNot Nothing Then
                                     myValue = myValue + CDbl(myCell.Value)
+                                    myCount = myCount + 1
                                 End If
                             End If
                         Next
                         If myMeas IsNot Nothing AndAlso Not String.IsNullOrEmpty(myMeas.FormatString) Then
                             SetData(MyRow, myColCount, Format(myValue, myMeas.FormatString))
                         ElseIf myMeas.IsPercent Then
-                            SetData(MyRow, myColCount, FormatPercent(myValue, 2, TriState.UseDefault, TriState.False, TriState.True))
+                            SetData(MyRow, myColCount, FormatPercent(If(myCount > 0, myValue / myCount, 0), 2, TriState.UseDefault, TriState.False, TriState.True))
                         Else
                             SetData(MyRow, myColCount, FormatNumber(myValue, 2, TriState.True, TriState.False, TriState.True))
                         End If
