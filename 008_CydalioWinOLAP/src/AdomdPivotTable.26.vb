@@ -98,6 +98,8 @@ Partial Public Class AdomdPivotTable
                                 End If
                             End If
 
+                            pr.EndRow = pr.EndRow + insertRows
+
                             For l = pr.StartRow + 1 To pr.StartRow + insertRows
 
                                 Me.SetCellFormatSpanRow(pr, l)
