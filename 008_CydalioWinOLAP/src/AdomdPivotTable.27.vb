@@ -82,10 +82,9 @@ Partial Public Class AdomdPivotTable
                                     spanRange.Caption = Me.GetRowValue(r, myPivotLevel.Ordinal)
                                     spanRange.DataValue = MyMem
                                     myPivotLevel.PivotRanges.Add(spanRange)
-                                    ' Rows.Count is assigned, not added to, so the grid ends
-                                    ' at this group's last placeholder row. For Bottom = 6 and
-                                    ' SpanCols = 1 that gives 8 rows, indexes 0 to 7.
-                                    Me.Rows.Count = spanRange.Bottom + 1 + SpanCols
+                                    ' Rows.Count grows by SpanCols, so the grid keeps all of
+                                    ' its rows and gains room for this group's placeholder rows.
+                                    Me.Rows.Count += SpanCols
 
                                     ' Existing ranges that IsPivotRange reports for this span
                                     ' are stretched by SpanCols so they also cover the
@@ -141,7 +140,7 @@ Partial Public Class AdomdPivotTable
                                                 Dim myPivotRange As PivotRange = Me.VerticalGrid.GetPivotRange(spanRange.Top, lvl)
                                                 If myPivotRange IsNot Nothing Then
                                                     ' for complex display
-                                                    myPivotRange.Bottom += 1
+                                                    myPivotRange.Bottom = Math.Max(myPivotRange.Bottom, r1)
                                                 End If
                                             Next
                                         End If
@@ -191,9 +190,8 @@ Partial Public Class AdomdPivotTable
                                                 spanRange.Caption = Me.GetRowValue(r, myPivotLevel.Ordinal)
                                                 spanRange.DataValue = MyMem
                                                 myPivotLevel.PivotRanges.Add(spanRange)
-                                                ' As above, the grid is cut to end at this group's
-                                                ' placeholder rows.
-                                                Me.Rows.Count = spanRange.Bottom + 1 + SpanCols
+                                                ' As above, the grid grows by SpanCols.
+                                                Me.Rows.Count += SpanCols
 
                                                 If Me.VerticalGrid.PivotRanges.Count > 0 Then
                                                     Dim overlapRanges As PivotRanges = Me.VerticalGrid.IsPivotRange(spanRange)
@@ -238,7 +236,7 @@ Partial Public Class AdomdPivotTable
                                                 spanRange.Caption = Me.GetRowValue(r, myPivotLevel.Ordinal)
                                                 spanRange.DataValue = MyMem
                                                 myPivotLevel.PivotRanges.Add(spanRange)
-                                                Me.Rows.Count = spanRange.Bottom + 1 + SpanCols
+                                                Me.Rows.Count += SpanCols
                                                 If Me.VerticalGrid.PivotRanges.Count > 0 Then
                                                     Dim overlapRanges As PivotRanges = Me.VerticalGrid.IsPivotRange(spanRange)
                                                     If overlapRanges.Count > 0 Then
@@ -277,7 +275,7 @@ Partial Public Class AdomdPivotTable
                                                             Dim myPivotRange As PivotRange = Me.VerticalGrid.GetPivotRange(spanRange.Top, lvl)
                                                             If myPivotRange IsNot Nothing Then
                                                                 ' for complex display
-                                                                myPivotRange.Bottom += 1
+                                                                myPivotRange.Bottom = Math.Max(myPivotRange.Bottom, r1)
                                                             End If
                                                         Next
                                                     End If
@@ -320,7 +318,7 @@ Partial Public Class AdomdPivotTable
                                     spanRange.Caption = Me.GetRowValue(r, myPivotLevel.Ordinal)
                                     spanRange.DataValue = MyMem
                                     myPivotLevel.PivotRanges.Add(spanRange)
-                                    Me.Rows.Count = spanRange.Bottom + 1 + SpanCols
+                                    Me.Rows.Count += SpanCols
                                     If Me.VerticalGrid.PivotRanges.Count > 0 Then
                                         Dim overlapRanges As PivotRanges = Me.VerticalGrid.IsPivotRange(spanRange)
                                         If overlapRanges.Count > 0 Then
@@ -359,7 +357,7 @@ Partial Public Class AdomdPivotTable
                                                 Dim myOlapDef As PivotRange = Me.VerticalGrid.GetPivotRange(spanRange.Top, lvl)
                                                 If myOlapDef IsNot Nothing Then
                                                     ' for complex display
-                                                    myOlapDef.Bottom += 1
+                                                    myOlapDef.Bottom = Math.Max(myOlapDef.Bottom, r1)
                                                 End If
                                             Next
                                         End If
