@@ -80,7 +80,7 @@ Partial Public Class AdomdPivotTable
                             MyPivotLevel.PivotRanges.Add(MyPivotRange)
                             ' Inserting rows shifts every later row down, so the merges returned
                             ' for this range are moved by the same count to stay aligned.
-                            Me.Rows.InsertRange(MyPivotRange.RowLeft + 1, iSumRowCount)
+                            Me.Rows.InsertRange(MyPivotRange.RowRight + 1, iSumRowCount)
                             If Me.PivotMerges.Count > 0 Then
                                 Dim MySubMyPivotRangeIn As PivotRanges
                                 MySubMyPivotRangeIn = Me.PivotMerges(MyPivotRange)
@@ -92,7 +92,7 @@ Partial Public Class AdomdPivotTable
                                 End If
                             End If
 
-                            For iSumRow As Integer = MyPivotRange.RowLeft + 1 To MyPivotRange.RowLeft + iSumRowCount
+                            For iSumRow As Integer = MyPivotRange.RowRight + 1 To MyPivotRange.RowRight + iSumRowCount
                                 Me.InitSumRow(MyPivotRange, iSumRow)
                                 ' Outer-level columns get the group's label, colour and member, so
                                 ' the subtotal row keeps its parent context.
@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
                                         Me.ForeColor_Row(iSumRow, iColumn) = Me.ForeColor_Row(i, MyPivotLevel.ID)
                                     Next
                                     If iColumnSumCount - MyPivotLevel.ID > 1 Then
-                                        Dim MyPivotRangeTemp As New PivotRange(MyPivotRange.RowLeft + 1, MyPivotRange.RowLeft + iSumRowCount, MyPivotLevel.ID + 1, iColumnSumCount)
+                                        Dim MyPivotRangeTemp As New PivotRange(MyPivotRange.RowRight + 1, MyPivotRange.RowRight + iSumRowCount, MyPivotLevel.ID + 1, iColumnSumCount)
                                         MyPivotRangeTemp.PivotMemberStartIndex = CType(obj, PivotMember).name
                                         Me.PivotMerges.Add(MyPivotRangeTemp)
                                     End If
