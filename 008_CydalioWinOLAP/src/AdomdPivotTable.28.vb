@@ -154,7 +154,7 @@ Partial Public Class AdomdPivotTable
                                             ' add one new spanrange (dimension ranges)
                                             mySpanedRange3.Member = CType(myMember, PivotMember).Caption
                                             ' A span covering a single row is not recorded.
-                                            If mySpanedRange3.RowCount > 1 Then Me.SpanedRanges.Add(mySpanedRange3)
+                                            If mySpanedRange3.RowCount > 1 AndAlso rindex = myRange.LastColumn + myMeasureCount Then Me.SpanedRanges.Add(mySpanedRange3)
                                         Else
                                             For tI As Integer = myLevel.Index + 1 To MeasureColCount - 1
                                                 SetCellValueName(rindex, tI, CType(myMember, PivotMember).Caption)
@@ -240,7 +240,7 @@ Partial Public Class AdomdPivotTable
                                                     ' add one new spanrange (dimension ranges)
                                                     mySpanedRange3.Member = CType(myMember, Microsoft.AnalysisServices.AdomdClient.Member).Caption
                                                     ' A span covering a single row is not recorded.
-                                                    If mySpanedRange3.RowCount > 1 Then Me.SpanedRanges.Add(mySpanedRange3)
+                                                    If mySpanedRange3.RowCount > 1 AndAlso rindex = myRange.LastColumn + myMeasureCount Then Me.SpanedRanges.Add(mySpanedRange3)
                                                 End If
                                             Next
                                         End If
@@ -311,7 +311,7 @@ Partial Public Class AdomdPivotTable
                                                     ' add one new spanrange (dimension ranges)
                                                     mySpanedRange3.Member = CType(myMember, Microsoft.AnalysisServices.AdomdClient.Member).Caption
                                                     ' A span covering a single row is not recorded.
-                                                    If mySpanedRange3.RowCount > 1 Then Me.SpanedRanges.Add(mySpanedRange3)
+                                                    If mySpanedRange3.RowCount > 1 AndAlso rindex = myRange.LastColumn + myMeasureCount Then Me.SpanedRanges.Add(mySpanedRange3)
                                                 End If
                                             Next
                                         End If
