@@ -244,6 +244,7 @@ Partial Public Class AdomdPivotTable
                                 Next
 
                             Else
+                                TempPaneRange = Nothing
                                 If Not Me.IsFirstPaneRowIndex(i, MyPivotLevel.Index) Then
                                     ' it is not the first column, get the connector pivot ranges
                                     e = GetPaneRowCount(i, MyPivotLevel.Index)
@@ -286,6 +287,7 @@ Partial Public Class AdomdPivotTable
                                 End If
                                 '----------------------------------------------------------------------
                                 ' create prow set data for the member
+                                If TempPaneRange IsNot Nothing Then
                                 Me.PivotRows.LastRow = TempPaneRange.EndIndex
 
 
@@ -354,6 +356,7 @@ Partial Public Class AdomdPivotTable
 
 
                                 Next PaneRow
+                                End If
 
                             End If
                         Else
