@@ -175,7 +175,7 @@ Partial Public Class AdomdPivotTable
                             ' Only ranges of more than one cell count as spans here.
                             If PreviousPivotRange.Count > 1 Then
                                 If Not l.PivotRanges.Contains(l.Level, y) Then
-                                    Dim colrange As New PivotRange(PreviousPivotRange.Top, PreviousPivotRange.Right, PreviousPivotRange.Left, PreviousPivotRange.Right)
+                                    Dim colrange As New PivotRange(PreviousPivotRange.Top, PreviousPivotRange.Bottom, PreviousPivotRange.Left, PreviousPivotRange.Right)
                                     colrange.Hierarchy = GetMemberHierarchy(l.Level, y)
                                     colrange.LabelText = PreviousLevelMemberValue
                                     l.PivotRanges.Add(colrange)
@@ -206,7 +206,7 @@ Partial Public Class AdomdPivotTable
                                                 SetCellStyle(x2, y1, GetCellStyleName(x2, colrange.Right))
                                                 SetCellData(x2, y1, GetCellData(x2, colrange.Right))
 
-                                                band = tb_PivotCells.Item(colrange.Right, x2)
+                                                band = tb_PivotCells.Item(x2, colrange.Right)
                                                 If Not band Is Nothing Then
                                                     SelectedRange = band
                                                     SelectedRange.SetRight(SelectedRange.Right + 1)
@@ -228,7 +228,7 @@ Partial Public Class AdomdPivotTable
                                                 SetCellValue(j1, y1, CType(PreviousLevelMemberValue, Microsoft.AnalysisServices.AdomdClient.Member).Caption)
                                                 SetCellStyle(j1, y1, GetCellStyleName(l.Level, y))
                                             Next
-                                            Dim LabelCellRange As New PivotRange(colrange.Bottom + 1, c1 - 1, PreviousPivotRange.Right + 1, colrange.Right + c2)
+                                            Dim LabelCellRange As New PivotRange(colrange.Bottom + 1, c1 - 1, colrange.Right + 1, colrange.Right + c2)
                                             LabelCellRange.Hierarchy = CType(PreviousLevelMemberValue, Microsoft.AnalysisServices.AdomdClient.Member).Caption
                                             If LabelCellRange.CellCount > 1 Then
                                                 tb_PivotCells.Add(LabelCellRange)
@@ -293,7 +293,7 @@ Partial Public Class AdomdPivotTable
                                         ' span's first cell and not from the new column.
                                         SetCellStyle(l.Level, y1, GetCellStyleName(l.Level, y))
 
-                                        If MaxVisibleLevel >= l.Level AndAlso MaxVisibleLevel < c1 - 1 Then
+                                        If MaxVisibleLevel >= l.Level AndAlso MaxVisibleLevel <= c1 - 1 Then
                                             For j1 As Integer = l.Level + 1 To c1 - 1
                                                 SetCellValue(j1, y1, CType(PreviousLevelMemberValue, Microsoft.AnalysisServices.AdomdClient.Member).Caption)
                                                 SetCellStyle(j1, y1, GetCellStyleName(l.Level, y))
