@@ -163,7 +163,7 @@ Partial Public Class AdomdPivotTable
 
                                     ' The level's own column takes the group summary.
                                     Me.SetColSum2(OneLevel.Index, d, PivotRange1.Summary)
-                                    Me.SetColSummariesByCol(OneLevel.Index, d, Me.ColSummariesByCol(OneLevel.Index, d))
+                                    Me.SetColSummariesByCol(OneLevel.Index, d, Me.ColSummariesByCol(OneLevel.Index, c))
 
 
                                     'aggregation januari 2008 test
@@ -205,7 +205,7 @@ Partial Public Class AdomdPivotTable
                                     'calculate the aggregations for the member level and add the column aggregations for expanded rows
 
                                     If OneLevel.PivotRanges.IsMemberExpanded(OneLevel.Index, c) = False Then
-                                        Dim PivotRangeMembers As New Cydalio.Olap.Data.PivotRange(PivotRange1.FromCol, PivotRange1.ToRow, PivotRange1.FromRow, PivotRange1.ToRow)
+                                        Dim PivotRangeMembers As New Cydalio.Olap.Data.PivotRange(PivotRange1.FromCol, PivotRange1.ToCol, PivotRange1.FromRow, PivotRange1.ToRow)
 
                                         PivotRangeMembers.RangeName = Me.RangeName(OneLevel.Index, c)
                                         PivotRangeMembers.Object = UniqueMember
@@ -240,7 +240,7 @@ Partial Public Class AdomdPivotTable
                                                     Me.SetUniqueMember(j, c1, Me.UniqueMember(j, PivotRangeMembers.ToRow))
 
                                                     Dim tempPivotRange As Cydalio.Olap.Data.PivotRange
-                                                    tempPivotRange = Me.PivotRanges.GetByRange(PivotRangeMembers.ToRow, j)
+                                                    tempPivotRange = Me.PivotRanges.GetByRange(j, PivotRangeMembers.ToRow)
                                                     If tempPivotRange Is Nothing = False Then
                                                         tempPivotRange.ToRow += 1
 
@@ -268,7 +268,7 @@ Partial Public Class AdomdPivotTable
                                                         Me.SetColSummariesByCol(helper, c1, Me.ColSummariesByCol(OneLevel.Index, c))
                                                     Next
 
-                                                    Dim PivotRangeAggregated As New Cydalio.Olap.Data.PivotRange(PivotRangeMembers.ToCol + 1, intspancolstopRow - 1, PivotRange1.ToRow + 1, PivotRangeMembers.ToRow + intmsrcount)
+                                                    Dim PivotRangeAggregated As New Cydalio.Olap.Data.PivotRange(PivotRangeMembers.ToCol + 1, intspancolstopRow - 1, PivotRangeMembers.ToRow + 1, PivotRangeMembers.ToRow + intmsrcount)
                                                     PivotRangeAggregated.RangeName = CType(UniqueMember, Microsoft.AnalysisServices.AdomdClient.Member).Caption
                                                     If PivotRangeAggregated.Rows > 1 Then
                                                         Me.PivotRanges.Add(PivotRangeAggregated)
