@@ -206,7 +206,7 @@ Partial Public Class AdomdPivotTable
                                         NewRange = New PivotRange(MyPivotLevel.Index + 1, myRowCount - 2, Range.ColTo + 1, Range.ColTo + myColNo)
                                         NewRange.GroupCaption = CType(MyObj, PivotMember).Caption
 
-                                        If NewRange.RowCount > 1 Then
+                                        If NewRange.RowCount > 1 AndAlso k = Range.ColTo + myColNo Then
                                             Me.FilteredFieldLeftRanges.Add(NewRange)
                                         End If
                                     Else
@@ -218,7 +218,7 @@ Partial Public Class AdomdPivotTable
                                         NewRange = New PivotRange(MyPivotLevel.Index + 1, myRowCount - 2, Range.ColTo + 1, Range.ColTo + myColNo)
                                         NewRange.GroupCaption = CType(MyObj, PivotMember).Caption
 
-                                        If NewRange.RowCount > 1 Then
+                                        If NewRange.RowCount > 1 AndAlso k = Range.ColTo + myColNo Then
                                             Me.FilteredFieldLeftRanges.Add(NewRange)
                                         End If
                                     End If
@@ -305,7 +305,7 @@ Partial Public Class AdomdPivotTable
 
                                             MyRange = New PivotRange(Range.RowTo + 1, myRowCount - 1, NewRange.ColTo + 1, NewRange.ColTo + myColNo)
                                             MyRange.GroupCaption = CType(MyObj, Member).Caption
-                                            If MyRange.RowCount > 1 Then
+                                            If MyRange.RowCount > 1 AndAlso k = NewRange.ColTo + myColNo Then
                                                 Me.FilteredFieldLeftRanges.Add(MyRange)
                                             End If
                                         End If
@@ -383,7 +383,7 @@ Partial Public Class AdomdPivotTable
 
                                         NewRange = New PivotRange(MyPivotLevel.Index + 1, myRowCount - 1, Range.ColTo + 1, Range.ColTo + myColNo)
                                         NewRange.GroupCaption = CType(MyObj, Member).Caption
-                                        If NewRange.RowCount > 1 Then
+                                        If NewRange.RowCount > 1 AndAlso k = Range.ColTo + myColNo Then
                                             Me.FilteredFieldLeftRanges.Add(NewRange)
                                         End If
                                     End If
