@@ -136,14 +136,13 @@ Partial Public Class AdomdPivotTable
                         Next
 
                         If Not MyRowMeasure Is Nothing AndAlso Not String.IsNullOrEmpty(MyRowMeasure.FormatString) Then
-                            ' Nothing is written when there are no values or their total is
-                            ' zero. A zero average therefore leaves the cell's earlier content
-                            ' in place.
-                            If MySumCount > 0 AndAlso MyAvgValue <> 0 Then
+                            ' Nothing is written when there are no values, which leaves the
+                            ' cell's earlier content in place.
+                            If MySumCount > 0 Then
                                 Me.SetData(MyDataRow, MySpanCol, Format(MyAvgValue / MySumCount, MyRowMeasure.FormatString))
                             End If
                         Else
-                            If MySumCount > 0 AndAlso MyAvgValue <> 0 Then
+                            If MySumCount > 0 Then
                                 Me.SetData(MyDataRow, MySpanCol, FormatPercent(MyAvgValue / MySumCount, 2, TriState.UseDefault, TriState.False, TriState.True))
                             End If
                         End If
