@@ -215,6 +215,50 @@ Partial Public Class AdomdPivotTable
                             End If
                         Next
                     Next
+                Case AxisPosition.Rows
+                    mvarRowCount = 0
+                    mvarColumnCount = PivotLayout.DataColumnCount
+                    mvarMeasure = Nothing
+                    ' The column at Cols.Fixed shows which rows belong to the measure.
+                    For mvarSourceRowIdx = mvarFirstRowIdx To Rows.Count - 1
+                        mvarMeasure = CType(GetUserData(mvarSourceRowIdx, mvarFirstColumnIdx), PivotMeasure)
+                        If mvarMeasure IsNot Nothing AndAlso String.Equals(mvarMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                            mvarRowCount += 1
+                        End If
+                    Next
+
+                    MySourceMeasure.InitializeData(mvarRowCount, mvarColumnCount)
+                    mvarMethod = CType(MySourceMeasure.Data, Array)
+
+                    For mvarSourceRowIdx = mvarFirstRowIdx To Rows.Count - 1
+                        mvarMeasure = CType(GetUserData(mvarSourceRowIdx, mvarFirstColumnIdx), PivotMeasure)
+                        If mvarMeasure Is Nothing OrElse Not String.Equals(mvarMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                            Continue For
+                        End If
+                        i += 1
+                        mvarColIdx = 0
+                        For mvarSourceColIdx = mvarFirstColumnIdx To Cols.Count - 1
+                            If Me(mvarSourceRowIdx, mvarSourceColIdx) IsNot Nothing AndAlso Me(mvarSourceRowIdx, mvarSourceColIdx).GetType() Is GetType(Cell) Then
+                                mvarSourceCell = CType(Me(mvarSourceRowIdx, mvarSourceColIdx), Cell)
+                                If mvarSourceCell IsNot Nothing Then
+                                    mvarMeasure = CType(GetUserData(mvarSourceRowIdx, mvarSourceColIdx), PivotMeasure)
+                                    If mvarMeasure IsNot Nothing AndAlso String.Equals(mvarMeasure.UniqueName, MySourceMeasure.UniqueName) Then
+                                        mvarColIdx += 1
+                                        mvarMethod.SetValue(0, i, mvarColIdx)
+                                        If mvarSourceCell.Value IsNot Nothing Then
+                                            If CDbl(mvarSourceCell.Value) < -1.0E+308 Then
+                                                mvarMethod.SetValue(0, i, mvarColIdx)
+                                            ElseIf CDbl(mvarSourceCell.Value) > 1.0E+308 Then
+                                                mvarMethod.SetValue(1.0E+308, i, mvarColIdx)
+                                            Else
+                                                mvarMethod.SetValue(CDbl(mvarSourceCell.Value), i, mvarColIdx)
+                                            End If
+                                        End If
+                                    End If
+                                End If
+                            End If
+                        Next
+                    Next
             End Select
         End If
 
