@@ -309,7 +309,7 @@ Partial Public Class AdomdPivotTable
                     Dim graphLabel As PivotGraphLabel
                     graphLabel = New PivotGraphLabel(str, str, i, Nothing, 0)
                     graphLabel.PivotGraphItemData = myRangeRow
-                    MyGraphData.PivotGraphLabels.Add(graphLabel)
+                    If (j = 1) Then MyGraphData.PivotGraphLabels.Add(graphLabel)
                 Next
                 ' Series captions and data come from the first row's measures, so series order
                 ' follows the order of MySourceMeasures.
@@ -319,6 +319,7 @@ Partial Public Class AdomdPivotTable
                 MyGraphData.PivotGraphSeries.Add(graphSerie)
             Next
         Catch ex As Exception
+            Return Nothing
         End Try
         Return MyGraphData
     End Function
