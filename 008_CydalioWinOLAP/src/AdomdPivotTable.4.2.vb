@@ -51,10 +51,10 @@ Partial Public Class AdomdPivotTable
                     MySegmentation.SegmentationCells.Add(MyTempCell)
                 Next
             Next
-        Catch ex As Exception
+        Finally
+            ' Runs in Finally, so redrawing resumes even if the loop throws.
+            Me.EndUpdate()
         End Try
-        ' Runs after the Try, so redrawing resumes even if the loop throws.
-        Me.EndUpdate()
         ' Cleared only after the loop, which fills the segmentation held in MySegmentation.
         MyMeasure.ChartSegmentation = Nothing
         Me.OnPropertyChanged(Me, PivotTableEvents.MeasureSegmentationReset, Nothing)
