@@ -250,6 +250,7 @@ Partial Public Class AdomdPivotTable
             Next
 
         Catch ex As Exception
+            Throw
         End Try
 
         Return MyPivotGraphData
