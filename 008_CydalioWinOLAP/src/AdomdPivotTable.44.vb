@@ -235,11 +235,11 @@ Partial Public Class AdomdPivotTable
                         If RowName <> "" Then RowName = RowName & "|"
                         RowName = RowName & MyRowMember.ToString
                     Next
-                    ' A label is added for every row on every measure pass. For example, 3
-                    ' rows and 2 measures give 6 data labels, where ik is the range column.
+                    ' A label is added for every row on the first measure pass only. For
+                    ' example, 3 rows and 2 measures give 3 data labels, where ik is the range column.
                     rowLabel = New PivotGraphLabel(RowName, RowName, ik, Nothing, 0)
                     RenvoyerAttributs(rowLabel, MyRow)
-                    MyPivotGraphData.DataLabels.Add(rowLabel)
+                    If i0 = 1 Then MyPivotGraphData.DataLabels.Add(rowLabel)
                 Next
                 ' Legend entries come from the first row only. Every row is built from the
                 ' same MyMeasures, so item i0 - 1 is the same measure in each row.

@@ -79,7 +79,7 @@ Partial Public Class AdomdPivotTable
 
             ' Exactly one primary and one secondary measure use the dedicated two-measure overload
             ' and skip everything below.
-            If MyPrimaryMeasures.Count = 1 AndAlso MySecondaryMeasures.Count = 1 Then
+            If MyPrimaryMeasures.Count = 1 AndAlso Not MySecondaryMeasures Is Nothing AndAlso MySecondaryMeasures.Count = 1 Then
                 Return GetGraphDataForPivotTable(MyPrimaryMeasures(0), MySecondaryMeasures(0))
             End If
 
@@ -281,13 +281,13 @@ Partial Public Class AdomdPivotTable
                                 If Not String.IsNullOrEmpty(genRowKey) Then genRowKey = genRowKey & "|"
                                 genRowKey = genRowKey & rngmbr.Caption
                             Next
-                            ' This runs inside the measure loop, so DataLabels receives one label
-                            ' per row for each measure: nbMeasures × nbRows labels in all.
+                            ' This runs inside the measure loop, but DataLabels receives labels
+                            ' only on the first measure: one label per row, nbRows labels in all.
                             Dim labl As New PivotGraphLabel(genRowKey, genRowKey, col0, Nothing, 0)
                             ' The label keeps its RangeRow as Key so a chart point can be traced
                             ' back to its members.
                             labl.Key = rng
-                            pivGraphData.DataLabels.Add(labl)
+                            If j = 1 Then pivGraphData.DataLabels.Add(labl)
                         Next
                         ' Legend text and Key come from the first row's value for this measure;
                         ' all rows share the same measure list.
