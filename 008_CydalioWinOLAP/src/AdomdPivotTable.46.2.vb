@@ -132,10 +132,10 @@ Partial Public Class AdomdPivotTable
         Dim SecondLetterIndex As Integer
 
         If MyIndex <= 26 Then Return String.Empty
-        ' Indices from 702 up give Floor(index / 26) above 26, so an empty prefix is returned
+        ' Indices above 702 lie beyond "ZZ", so an empty prefix is returned
         ' and the caller falls back to "C" plus the index.
         FirstLetterIndex = CInt(Math.Floor(MyIndex / 26))
-        If FirstLetterIndex > 26 Then Return String.Empty
+        If MyIndex > 702 Then Return String.Empty
         SecondLetterIndex = MyIndex Mod 26
         ' A multiple of 26 ends in "Z", so the prefix letter steps back one: 52 gives Floor 2,
         ' mod 0, prefix "A", label "AZ".
@@ -175,7 +175,7 @@ Partial Public Class AdomdPivotTable
                     prefix = Me.GetGridNumerPrefix(k)
                     If String.IsNullOrEmpty(prefix) Then
                         ' Indices beyond the two-letter range are labelled "C" plus the index,
-                        ' for example "C702".
+                        ' for example "C703".
                         Me.SetData(0, k, "C" & k.ToString())
                     ElseIf letterIndex <> 0 Then
                         Me.SetData(0, k, String.Format("{0}", prefix & CStr(Chr(65 + letterIndex - 1))))
