@@ -234,6 +234,10 @@ Partial Public Class AdomdPivotTable
                 End If
             End If
 
+            If MyRebuild AndAlso vParserBuilder Is Nothing Then
+                vParserBuilder = New OlapParser.ParserBuilder(CType(Me.Cube, Connectors.Olap.Cube))
+            End If
+
             ' Defaults for a cell set without a row axis: one row and zero depth.
             Me.RowAxisMaxDepth = 0
             Me.RowCount = 1
@@ -572,6 +576,7 @@ Partial Public Class AdomdPivotTable
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
