@@ -45,7 +45,7 @@ Partial Public Class AdomdPivotTable
             End If
             ' With exactly one primary and one secondary measure, both are passed to the
             ' two-measure GetGraphData overload.
-            If MyPrimaryMeasures.Count = 1 AndAlso MySecondaryMeasures.Count = 1 Then
+            If MyPrimaryMeasures.Count = 1 AndAlso MySecondaryMeasures IsNot Nothing AndAlso MySecondaryMeasures.Count = 1 Then
                 Return GetGraphData(MyPrimaryMeasures(0), MySecondaryMeasures(0))
             End If
             Dim MyRelativePosition As Integer = 0
@@ -228,7 +228,7 @@ Partial Public Class AdomdPivotTable
                     ' The RangeRow is kept in Tag, so a chart point can be traced back to its
                     ' header members.
                     MyDataLabel.Tag = MyRangeRow
-                    MyGraphData.DataLabels.Add(MyDataLabel)
+                    If MyRelativePosition = 1 Then MyGraphData.DataLabels.Add(MyDataLabel)
                 Next
                 ' The legend caption and Tag come from the first row's measure at this position.
                 Dim MyLegendText As String = CStr(MyRangeRows(0).RangeRowMeasures(MyRelativePosition - 1).Caption)
