@@ -115,9 +115,11 @@ Partial Public Class AdomdPivotTable
                 End If
 
             Catch ex As Exception
+                ProceedAffectData = False
+            Finally
+                Me.OnPropertyChanged(Me, PivotTableEvents.PropertyChanged, Nothing)
             End Try
 
-            Me.OnPropertyChanged(Me, PivotTableEvents.PropertyChanged, Nothing)
             Return ProceedAffectData
         End If
 
