@@ -192,12 +192,12 @@ Partial Public Class AdomdPivotTable
 								Next
 
 								MyCaption = MyMembers.GetCaption(False)
-								If Not String.IsNullOrEmpty(MyCaption) Then
+								If MySeriesIndex = 1 AndAlso Not String.IsNullOrEmpty(MyCaption) Then
 									' Series titles are keyed by grid column index and axis
 									' labels by grid row index, not by position in the value
 									' array.
 									MyGraph3DData.SeriesTitles.Add(New PivotGraphLabel(MyCaption, MyCaption, MyColIndex, Nothing, 0))
-								ElseIf Not String.IsNullOrEmpty(MyMeasuresCaption) Then
+								ElseIf MySeriesIndex = 1 AndAlso Not String.IsNullOrEmpty(MyMeasuresCaption) Then
 									MyGraph3DData.SeriesTitles.Add(New PivotGraphLabel(MyMeasuresCaption, MyMeasuresCaption, MyColIndex, Nothing, 0))
 								End If
 							Next
@@ -283,9 +283,9 @@ Partial Public Class AdomdPivotTable
 								Next
 
 								MyCaption = MyMembers.GetCaption(False)
-								If Not String.IsNullOrEmpty(MyCaption) Then
+								If MySeriesIndex = 1 AndAlso Not String.IsNullOrEmpty(MyCaption) Then
 									MyGraph3DData.SeriesTitles.Add(New PivotGraphLabel(MyCaption, MyCaption, MyColIndex, Nothing, 0))
-								ElseIf Not String.IsNullOrEmpty(MyMeasuresCaption) Then
+								ElseIf MySeriesIndex = 1 AndAlso Not String.IsNullOrEmpty(MyMeasuresCaption) Then
 									MyGraph3DData.SeriesTitles.Add(New PivotGraphLabel(MyMeasuresCaption, MyMeasuresCaption, MyColIndex, Nothing, 0))
 								End If
 							Next
