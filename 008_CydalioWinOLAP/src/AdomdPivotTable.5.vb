@@ -93,7 +93,7 @@ Partial Public Class AdomdPivotTable
                             ' when the cell names one and that style exists, otherwise the
                             ' fallback style. Cells with the parent style always get the
                             ' fallback, never a segmentation style.
-                            If String.Equals(Me.GetCellStyle(rw, cl).Name, MyException.StyleName) Then
+                            If Me.CellHasStyle(rw, cl, MyException.StyleName) Then
                                 cell = CType(s.Cells(rw, cl), ISegmentationCell)
                                 If cell IsNot Nothing AndAlso Not String.IsNullOrEmpty(cell.StyleName) Then
                                     If Me.Styles(cell.StyleName) IsNot Nothing Then
@@ -106,7 +106,7 @@ Partial Public Class AdomdPivotTable
                                     ' rem : apply old style
                                     Me.SetCellStyle(rw, cl, oldstyle)
                                 End If
-                            ElseIf String.Equals(Me.GetCellStyle(rw, cl).Name, MyException.ParentStyleName) Then
+                            ElseIf Me.CellHasStyle(rw, cl, MyException.ParentStyleName) Then
                                 ' rem : apply old style
                                 Me.SetCellStyle(rw, cl, oldstyle)
                             End If
@@ -118,10 +118,10 @@ Partial Public Class AdomdPivotTable
                 Else
                     For i = firstCol To Me.Cols.Count - 1
                         For j = firstRow To Me.Rows.Count - 1
-                            If String.Equals(Me.GetCellStyle(j, i).Name, MyException.StyleName) Then
+                            If Me.CellHasStyle(j, i, MyException.StyleName) Then
                                 ' rem : apply old style
                                 Me.SetCellStyle(j, i, oldstyle)
-                            ElseIf String.Equals(Me.GetCellStyle(j, i).Name, MyException.ParentStyleName) Then
+                            ElseIf Me.CellHasStyle(j, i, MyException.ParentStyleName) Then
                                 ' rem : apply old style
                                 Me.SetCellStyle(j, i, oldstyle)
                             End If
@@ -132,10 +132,10 @@ Partial Public Class AdomdPivotTable
             Else
                 For k = firstCol To Me.Cols.Count - 1
                     For l = firstRow To Me.Rows.Count - 1
-                        If String.Equals(Me.GetCellStyle(l, k).Name, MyException.StyleName) Then
+                        If Me.CellHasStyle(l, k, MyException.StyleName) Then
                             ' rem : apply old style
                             Me.SetCellStyle(l, k, oldstyle)
-                        ElseIf String.Equals(Me.GetCellStyle(l, k).Name, MyException.ParentStyleName) Then
+                        ElseIf Me.CellHasStyle(l, k, MyException.ParentStyleName) Then
                             ' rem : apply old style
                             Me.SetCellStyle(l, k, oldstyle)
                         End If
@@ -160,6 +160,11 @@ Partial Public Class AdomdPivotTable
         Catch ex As System.Exception
         End Try
     End Sub
+
+    Private Function CellHasStyle(ByVal row As Integer, ByVal col As Integer, ByVal styleName As String) As Boolean
+        Dim cs As C1.Win.C1FlexGrid.CellStyle = Me.GetCellStyle(row, col)
+        Return cs IsNot Nothing AndAlso String.Equals(cs.Name, styleName)
+    End Function
 
 #End Region
 
