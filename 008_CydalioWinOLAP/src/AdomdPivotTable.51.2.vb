@@ -289,14 +289,16 @@ Partial Public Class AdomdPivotTable
 
                                 If calcMemberParentUniqueNode IsNot Nothing AndAlso Not String.IsNullOrEmpty(calcMemberParentUniqueNode.InnerText) Then
                                     calcmemberoud = Nothing
-                                    ' With a Level parent, the member is built on the cube's
-                                    ' DefaultLevel, and ParentUniqueName only has to be non-empty.
-                                    ' With a Member parent, that unique name must resolve. Any
-                                    ' other parent kind, or an unresolved member, drops this
+                                    ' With a Level or Member parent, that unique name must
+                                    ' resolve to a level or member of that kind. Any other
+                                    ' parent kind, or an unresolved level or member, drops this
                                     ' calculated member.
                                     Select Case (CStr(calcMemberParentNode.InnerText))
                                         Case GetType(Level).ToString
-                                            calcmemberoud = New CalculatedMember(Me.Cube.DefaultLevel)
+                                            levelItem = Me.Cube.Level(calcMemberParentUniqueNode.InnerText)
+                                            If Not levelItem Is Nothing Then
+                                                calcmemberoud = New CalculatedMember(levelItem)
+                                            End If
                                         Case GetType(Member).ToString
                                             memberItem = Me.Cube.Member(calcMemberParentUniqueNode.InnerText)
                                             If Not memberItem Is Nothing Then
