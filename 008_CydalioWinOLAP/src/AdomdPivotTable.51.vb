@@ -154,7 +154,7 @@ Partial Public Class AdomdPivotTable
                             Next
 
                             Dim RowCaption As String = RowCaptions.ToString()
-                            If String.IsNullOrEmpty(RowCaption) Then
+                            If String.IsNullOrEmpty(RowCaption) AndAlso Not MySourceMeasure Is Nothing Then
                                 RowCaption = MySourceMeasure.Caption
                             End If
                             If Not String.IsNullOrEmpty(RowCaption) Then
