@@ -159,8 +159,10 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                                         ' as Nothing, and the item is dropped without error.
                                         Select Case ParentNode.InnerText
                                             Case GetType(Cydalio.Connectors.Olap.Level).Name
-                                                Dim ParentLevel As Cydalio.Connectors.Olap.Level = Me.Cube.DefaultLevel
-                                                MyCalculatedMember = New Cydalio.Connectors.Olap.CalculatedMember(ParentLevel)
+                                                Dim ParentLevel As Cydalio.Connectors.Olap.Level = Me.Cube.Levels(ParentUniqueNameNode.InnerText)
+                                                If ParentLevel IsNot Nothing Then
+                                                    MyCalculatedMember = New Cydalio.Connectors.Olap.CalculatedMember(ParentLevel)
+                                                End If
                                             Case GetType(Cydalio.Connectors.Olap.Member).Name
                                                 Dim ParentMember As Cydalio.Connectors.Olap.Member = Me.Cube.Members(ParentUniqueNameNode.InnerText)
                                                 If ParentMember IsNot Nothing Then
