@@ -76,7 +76,7 @@ Partial Public Class AdomdPivotTable
             .WriteElementString("LeftMargin", "1cm")
             .WriteElementString("RightMargin", "1cm")
             .WriteElementString("Language", "=User.Language")
-            .WriteElementString("Width", "21cm")
+            .WriteElementString("Width", "19cm")
 
             .WriteStartElement("DataSources")
             .WriteStartElement("DataSource")
