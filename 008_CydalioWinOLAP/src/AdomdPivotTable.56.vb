@@ -139,9 +139,9 @@ Partial Public Class AdomdPivotTable
                     ' in the member's own order.
                     If Not CurrentPivotLevel.Level.LevelProperties.Find(CurrentProperty.UniqueName) Is Nothing Then
                         HtmlRepeaterRow = "<tr><td><parm>@PropertyName</parm></td><td><b><parm>@PropertyValue</parm></b></td></tr>"
-                        HtmlRepeaterRow = Replace(HtmlRepeaterRow, "@PropertyName", CurrentProperty.Name)
+                        HtmlRepeaterRow = Replace(HtmlRepeaterRow, "@PropertyName", Replace(Replace(CurrentProperty.Name, "<", "&lt;"), ">", "&gt;"))
                         ' A property with no value shows as an empty cell.
-                        HtmlRepeaterRow = Replace(HtmlRepeaterRow, "@PropertyValue", CStr(If(CurrentProperty.Value Is Nothing, String.Empty, CurrentProperty.Value.ToString)))
+                        HtmlRepeaterRow = Replace(HtmlRepeaterRow, "@PropertyValue", Replace(Replace(CStr(If(CurrentProperty.Value Is Nothing, String.Empty, CurrentProperty.Value.ToString)), "<", "&lt;"), ">", "&gt;"))
                         Xhtml &= HtmlRepeaterRow
                     End If
 
