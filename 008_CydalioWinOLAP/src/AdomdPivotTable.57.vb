@@ -353,6 +353,7 @@ Partial Public Class AdomdPivotTable
                         If valueCount <= 0 Then Continue For
 
                         For snapShotColIndex As Integer = firstCol To Me.Cols.Count - 1
+                            If Me.Cols(snapShotColIndex).UserData IsNot Nothing Then Continue For
                             Dim cellValue As Object = Me.GetValueFromCache(snapShotRowIndex, snapShotColIndex)
                             r = New RangeRow(rm)
 
