@@ -64,6 +64,7 @@ Partial Public Class AdomdPivotTable
                             ' Upper-limit cells go back to their segment style when the
                             ' segmentation cell names a registered style. Otherwise, as with
                             ' lower-limit cells, they get NewStyle.
+                            If Me.GetCellStyle(RowValue, ColumnValue) Is Nothing Then Continue For
                             If Me.GetCellStyle(RowValue, ColumnValue).Name = MyException.UpperStyle Then
                                 MySegmentationCell = CType(MySegmentation.SegmentationCells.Item(RowValue, ColumnValue), ISegmentationCell)
                                 If MySegmentationCell Is Nothing Then
@@ -86,6 +87,7 @@ Partial Public Class AdomdPivotTable
                 Else
                     For ColumnValue = LowColumnValue To Me.Cols.Count - 1
                         For RowValue = LowRowValue To Me.Rows.Count - 1
+                            If Me.GetCellStyle(RowValue, ColumnValue) Is Nothing Then Continue For
                             If Me.GetCellStyle(RowValue, ColumnValue).Name = MyException.UpperStyle Then
                                 Me.SetCellStyle(RowValue, ColumnValue, NewStyle)
                             ElseIf Me.GetCellStyle(RowValue, ColumnValue).Name = MyException.LowerStyle Then
@@ -98,6 +100,7 @@ Partial Public Class AdomdPivotTable
             Else
                 For ColumnValue = LowColumnValue To Me.Cols.Count - 1
                     For RowValue = LowRowValue To Me.Rows.Count - 1
+                        If Me.GetCellStyle(RowValue, ColumnValue) Is Nothing Then Continue For
                         If Me.GetCellStyle(RowValue, ColumnValue).Name = MyException.UpperStyle Then
                             Me.SetCellStyle(RowValue, ColumnValue, NewStyle)
                         ElseIf Me.GetCellStyle(RowValue, ColumnValue).Name = MyException.LowerStyle Then
