@@ -120,14 +120,15 @@ Partial Public Class AdomdPivotTable
         mypfCol = Nothing
         mypf = Nothing
         ' The dialog's Value1, Value2 and TextBoxExp1 are read inside this Using block because
-        ' the dialog is disposed when the block ends. The ShowDialog result is not checked;
-        ' only IsAllSlices decides whether a filter is built.
+        ' the dialog is disposed when the block ends. A cancelled dialog (DialogOk False: both
+        ' its buttons only hide it) builds no filter; otherwise IsAllSlices decides whether a filter is built.
         Using mydlg As New DialogIsolateCells(MyAdomdPivotCell.DataField, Me.ScenarioId)
             ' Both bounds start at the cell's own value. A value that CDbl cannot convert
             ' throws here, before the dialog opens.
             mydlg.Value1 = CDbl(MyAdomdPivotCell.Cell.Value)
             mydlg.Value2 = CDbl(MyAdomdPivotCell.Cell.Value)
             mydlg.ShowDialog(Me)
+            If Not mydlg.DialogOk Then Return
 
             If mydlg.IsAllSlices Then
                 ' The column-axis filter is built only when the cell has row members, and the
