@@ -313,6 +313,7 @@ Partial Public Class AdomdPivotTable
                 End If
 
             End If
+            If MyRebuild = True AndAlso MyParser Is Nothing Then MyParser = New OlapParser.ParserBuilder(Me.OlapCube)
             ' The row defaults are reset even when the cell set has no row axis.
             Me.Pivot.RowLevelNumber = 0
             Me.Pivot.RowLevelCount = 1
