@@ -72,6 +72,7 @@ Partial Public Class AdomdPivotTable
             ' A selection that mixes data-styled cells with other cells returns myEmptyRange
             ' instead of the base selection.
             If myCells > 0 AndAlso myRows > 0 Then
+                myEmptyRange = Me.GetCellRange(-1, -1)
                 Return myEmptyRange
             End If
             Return myCellRange
