@@ -57,6 +57,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
             PivotMemberFound = False
 
             For Each i As Cydalio.Connectors.Olap.Member In MyMembers
+                Dim MemberFound As Boolean = False
                 Select Case TableAxisIndex
 
                     Case PivotAxisIndex.Rows
@@ -92,20 +93,21 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                                             If String.Equals(ThisMember.UniqueName, i.UniqueName) Then
                                                 'a match was made
                                                 PivotMemberFound = True
+                                                MemberFound = True
                                                 Me.Hilite(Ci, SubH.Level) = True
                                             End If
                                         End If
 
-                                        ' Stops scanning this level once PivotMemberFound is True.
+                                        ' Stops scanning this level once the current member is found.
                                         ' The check after the row loop then ends the level loop
                                         ' too.
-                                        If PivotMemberFound Then Exit For
+                                        If MemberFound Then Exit For
                                     End If
 
                                 Next
                             End If
 
-                            If PivotMemberFound Then Exit For
+                            If MemberFound Then Exit For
                         Next
 
                     Case PivotAxisIndex.Columns
