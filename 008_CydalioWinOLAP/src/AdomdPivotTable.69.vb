@@ -304,7 +304,7 @@ Partial Class AdomdPivotTable
                                 ' Every child of this node must be an element. Any other node
                                 ' type fails the loop's cast.
                                 For Each CVParallelPeriodElement As Xml.XmlElement In _CVMemberElement.ChildNodes
-                                    Dim _CVParallelPeriod As CVParallelPeriod
+                                    Dim _CVParallelPeriod As CVParallelPeriod = Nothing
                                     'determine parallel period type
                                     If CVParallelPeriodElement.Name.Equals(GetType(CVParallelPeriod).ToString) Then
                                         ' For a range, the parallel period is created against
