@@ -67,10 +67,10 @@ Partial Public Class AdomdPivotTable
 
             Dim ThisAxisIndex As PivotAxisIndex
             ThisAxisIndex = Me.GetTableAxisIndex(RequestedMember.ParentHierarchy)
-            ' Exit Sub, not Continue For: a member whose hierarchy sits in the grid corner stops
-            ' all remaining requested members.
+            ' A member whose hierarchy sits in the grid corner is skipped; the remaining
+            ' requested members are still handled.
             If ThisAxisIndex = PivotAxisIndex.GridCorner Then
-                Exit Sub
+                Continue For
             End If
             Dim OldHierarchy As PivotHierarchy
             OldHierarchy = Nothing
@@ -89,9 +89,9 @@ Partial Public Class AdomdPivotTable
 
                     End If
             End Select
-            ' This also ends the whole method, so later requested members are not processed.
+            ' A member whose hierarchy is not on either axis is skipped; later requested members are still processed.
             If OldHierarchy Is Nothing Then
-                Exit Sub
+                Continue For
             End If
             For i As Integer = 0 To RequestedAncestors.Count - 1
 

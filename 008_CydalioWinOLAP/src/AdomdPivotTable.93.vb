@@ -35,11 +35,11 @@ Partial Public Class AdomdPivotTable
 
             'Get Dimension and Cube(s)
             Dim index As PivotAxisIndex = GetTableAxisIndex(DirectCast(m.Dimension, Cydalio.Connectors.Olap.Hierarchy))
-            ' This is Exit Sub, not Continue For, so a member whose hierarchy is on neither axis
-            ' stops all the members after it too.
+            ' A member whose hierarchy is on neither axis is skipped; the members after it are
+            ' still handled.
             If index = PivotAxisIndex.None Then
                 'Below algorithm shows additional members from Cube. So it is not supporting in Real-time cube generation
-                Exit Sub
+                Continue For
             End If
 
             'Get Baseline Hierarchy / PivotHierarchy
@@ -55,9 +55,9 @@ Partial Public Class AdomdPivotTable
                         PivotHierarchy = Me.PivotTableAxes(1).Hierarchies(m.Dimension.UniqueName)
                     End If
             End Select
-            ' A hierarchy missing from its axis also ends the whole loop, not just this member.
+            ' A hierarchy missing from its axis skips only this member.
             If PivotHierarchy Is Nothing Then
-                Exit Sub
+                Continue For
             End If
 
 
