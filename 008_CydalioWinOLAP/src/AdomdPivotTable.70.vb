@@ -227,12 +227,12 @@ Partial Public Class AdomdPivotTable
                                         ParentType = ASParent.InnerText
                                         Select Case ParentType
                                             Case GetType(OlapConnector.Level).Name
-                                                ' A Level parent always takes the pivot table's
-                                                ' DefaultLevel. ParentUniqueName must still be
-                                                ' non-empty to reach this point, but it is only used
-                                                ' to look up a Member parent.
-                                                CurrentLevelC = mvarPivottable.DefaultLevel
-                                                CurrentCalculatedMeasure = New OlapConnector.CalculatedMember(CurrentLevelC)
+                                                ' A Level parent is looked up by ParentUniqueName,
+                                                ' the same way as a Member parent.
+                                                CurrentLevelC = mvarPivottable.Levels(ParentName.InnerText)
+                                                If Not CurrentLevelC Is Nothing Then
+                                                    CurrentCalculatedMeasure = New OlapConnector.CalculatedMember(CurrentLevelC)
+                                                End If
                                             Case GetType(OlapConnector.Member).Name
                                                 varMember = mvarPivottable.Members(ParentName.InnerText)
                                                 If Not varMember Is Nothing Then
