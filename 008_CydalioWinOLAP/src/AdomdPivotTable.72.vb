@@ -54,6 +54,7 @@ Partial Public Class AdomdPivotTable
                 (Me.CubricSource IsNot Nothing) Then
                 ' This inner Try keeps a malformed layout string from stopping the Save call
                 ' that follows.
+                Dim layoutCleared As Boolean = False
                 Try
                     Dim pivotDefinitionRootNode As System.Xml.XmlNode = _
                         CType(mvarPivotQuery.GetXmlNode, System.Xml.XmlNode)
@@ -62,20 +63,25 @@ Partial Public Class AdomdPivotTable
                         ' RemoveAll clears the node's children and attributes first, so an
                         ' empty layout string leaves the definition node empty rather than
                         ' keeping the old layout.
-                        pivotDefinitionRootNode.RemoveAll()
                         PddcStr = CType(Me.LayoutString(Me.CubricSource), String)
+                        pivotDefinitionRootNode.RemoveAll()
+                        layoutCleared = True
                         If Not String.IsNullOrEmpty(PddcStr) Then
                             SetXmlAttributeValue(pivotDefinitionRootNode, PddcStr)
                         End If
                     End If
                 Catch ex As Exception
+                    If layoutCleared Then
+                        Throw
+                    End If
                 End Try
             End If
 
             ' Save runs only after every Include step succeeds. An exception in any earlier
-            ' step reaches the outer Catch, so nothing is saved and the caller is not told.
+            ' step reaches the outer Catch, so nothing is saved and the exception is passed on.
             mvarPivotQuery.CubricQuery.Save()
         Catch ex As Exception
+            Throw
         End Try 'catch
 
     End Sub
