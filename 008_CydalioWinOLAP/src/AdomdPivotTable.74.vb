@@ -208,9 +208,9 @@ Partial Public Class AdomdPivotTable
 
                     Dim sFieldTitle As String
                     If oColField.Hierarchy.UseNameColumnInMDX Then
-                        ' With Hierarchy.Name "Geo" and Level.Name "City", the expression
-                        ' becomes "=Fields!Geo_City.value".
-                        sFieldTitle = String.Concat(oColField.Hierarchy.Name, "_", oColField.Level.Name)
+                        ' Same three-part name as the query field built above, so the
+                        ' expression becomes "=Fields!City_3_[Geo].[City].value".
+                        sFieldTitle = String.Concat(oColField.Level.Name, "_", oColField.Hierarchy.Value.ToString, "_", oColField.Level.RawValue.ToString)
                     Else
                         sFieldTitle = oColField.Level.RawValue.ToString
                     End If
