@@ -228,9 +228,11 @@ Partial Public Class AdomdPivotTable
 
             If String.IsNullOrEmpty(MyExpression) Then
                 MyExpression = String.Empty
-                ' This fallback PivotMember has no ParserFunction set, so the engine path is
-                ' built without BottomCount.
-                MyExpression = CStr(Me.MDMEngine.GetExpressionPath(New Cydalio.Olap.Data.PivotMember(MyMember.UniqueName, MyMember.Name, MyAxis, AdomdHelper.GetParentLevel(MyCube, MyMember)), True))
+                ' This fallback PivotMember carries the same ParserFunction, so the engine path
+                ' is built with BottomCount.
+                MyPivotMember = New Cydalio.Olap.Data.PivotMember(MyMember.UniqueName, MyMember.Name, MyAxis, AdomdHelper.GetParentLevel(MyCube, MyMember))
+                MyPivotMember.ParserFunction = MyParserFunction
+                MyExpression = CStr(Me.MDMEngine.GetExpressionPath(MyPivotMember, True))
             End If
         End If
 
