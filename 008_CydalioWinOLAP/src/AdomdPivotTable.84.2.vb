@@ -37,7 +37,7 @@ Partial Public Class AdomdPivotTable
                             m = CType(_BindGrid.Item(_ColumnCount - 1, summaryMes), PivotMeasure)
                             summaryMes += 1
                         End If
-                    ElseIf Not dmByFQ(CType(_BindGrid.Item(i, _BindGrid.MergedRanges(0, i - 1, _BindGrid.Rows.Count - 1, i - 1).TopRow), PivotMeasure), m) Then
+                    ElseIf Not dmByFQ(CType(_BindGrid.Item(_BindGrid.MergedRanges(0, i - 1, _BindGrid.Rows.Count - 1, i - 1).TopRow, i), PivotMeasure), m) Then
                         If summaryMes <= _Measures.Count - 1 Then
                             m = CType(_BindGrid.Item(_ColumnCount - 1, summaryMes), PivotMeasure)
                             summaryMes += 1
@@ -170,7 +170,7 @@ Partial Public Class AdomdPivotTable
                             m = CType(_BindGrid.Item(_ColumnCount - 1, summaryMes), PivotMeasure)
                             summaryMes += 1
                         End If
-                    ElseIf Not dmByFQ(CType(_BindGrid.Item(i, _BindGrid.MergedRanges(0, i - 1, _BindGrid.Rows.Count - 1, i - 1).TopRow), PivotMeasure), m) Then
+                    ElseIf Not dmByFQ(CType(_BindGrid.Item(_BindGrid.MergedRanges(0, i - 1, _BindGrid.Rows.Count - 1, i - 1).TopRow, i), PivotMeasure), m) Then
                         If summaryMes <= _Measures.Count - 1 Then
                             m = CType(_BindGrid.Item(_ColumnCount - 1, summaryMes), PivotMeasure)
                             summaryMes += 1
@@ -239,7 +239,7 @@ Partial Public Class AdomdPivotTable
                     ' This AllColumn entry is what gets stored at the measure-name cell unless
                     ' the merge branch below replaces it with a range-based one.
                     calcM = New CalculatedRowCol(_MeasureOnCol + k, PivotShowMode.AllColumn)
-                    For i = LeftFields.Count To _BindGrid.Cols.Count - 1
+                    For i = LeftFields.Count To _ColumnCount - 1
                         _BindGrid.SetData(i, col.Index, m.Caption & " (Max)")
                         _BindGrid.SetStyle(i, col.Index, Me.EffectiveStyle(i, col.Index - 1))
                     Next
@@ -257,7 +257,7 @@ Partial Public Class AdomdPivotTable
                             End If
                         End If
                         rg = New PivotRange(LeftFields.Count, _ColumnCount - 1, col.Index, col.Index)
-                        rg.Caption &= " (Max)"
+                        rg.Caption = m.Caption & " (Max)"
                         Me.CurrentQuery.MeasureOnCols.Add(rg)
 
                         m1 = Me.GetMeasureOfColumn(col1)
@@ -307,7 +307,7 @@ Partial Public Class AdomdPivotTable
                             ' All cells equal to the row maximum get totalStyle, so ties are
                             ' highlighted together.
                             If maxVal <> Double.MinValue Then
-                                For col1 = _ColumnCount To _BindGrid.Cols.Count - 1
+                                For col1 = LeftFields.Count To _BindGrid.Cols.Count - 1
                                     If _BindGrid.Item(row, col1) Is Nothing Then
                                         m1 = CType(Me.GetMeasureOfCell(_MeasureOnRow, col1), PivotMeasure)
                                         If m1 IsNot Nothing Then
@@ -327,7 +327,7 @@ Partial Public Class AdomdPivotTable
                     '------------------------Add ROW_Max
                     maxVal = Double.MinValue
                     For col1 = _ColumnCount To _BindGrid.Cols.Count - 1
-                        If _BindGrid.Item(row, col1) Is Nothing Then
+                        If _BindGrid.Item(Row1.Index, col1) Is Nothing Then
                             val1 = Me.GetValue(Row1.Index, col1)
                             If val1 IsNot Nothing AndAlso maxVal < val1 Then
                                 maxVal = val1
@@ -336,7 +336,7 @@ Partial Public Class AdomdPivotTable
                     Next
 
                     For col1 = _ColumnCount To _BindGrid.Cols.Count - 1
-                        If _BindGrid.Item(row, col1) Is Nothing Then
+                        If _BindGrid.Item(Row1.Index, col1) Is Nothing Then
                             val1 = Me.GetValue(Row1.Index, col1)
                             If val1 IsNot Nothing AndAlso maxVal = CDbl(val1) Then
                                 Me.SetStyle(Row1.Index, col1, totalStyle)
