@@ -114,7 +114,7 @@ Partial Public Class AdomdPivotTable
             ' Format when both are set, and the format stays empty when the measure is not
             ' found.
             CurrMeasure = DirectCast(Me.PivotMeasures.Item(MeasureName), PivotMeasure)
-            If CurrMeasure IsNot Nothing AndAlso CurrMeasure.Format <> "" Then
+            If CurrMeasure IsNot Nothing Then
                 If Not String.IsNullOrEmpty(CurrMeasure.Format) Then
                     MeasureFormat = CurrMeasure.Format
                 End If
