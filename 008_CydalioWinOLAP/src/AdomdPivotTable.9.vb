@@ -448,6 +448,7 @@ Partial Public Class AdomdPivotTable
             Next ii2
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
