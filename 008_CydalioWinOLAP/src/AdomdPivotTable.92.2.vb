@@ -517,10 +517,12 @@ Partial Public Class AdomdPivotTable
                                 For MyCol As Integer = MyColStart To Me.Cols.Count - 1
                                     If Me.Cols(MyCol).UserData Is Nothing Then
                                         MyCount = 0
+                                        Dim MyFound As Boolean = False
                                         For MyRow As Integer = MyRowStart To Me.Rows.Count - 1
                                             If Me.Rows(MyRow).UserData Is Nothing Then
                                                 MyMeasure2 = CType(Me.PivotMeasure(MyRow, MyCol), PivotMeasure)
                                                 If Not MyMeasure2 Is Nothing AndAlso Object.Equals(MyMeasure.UniqueName, MyMeasure2.UniqueName) Then
+                                                    MyFound = True
                                                     myValue = Me(MyRow, MyCol)
                                                     If Not myValue Is Nothing Then
                                                         MyCount += 1
@@ -528,9 +530,9 @@ Partial Public Class AdomdPivotTable
                                                 End If
                                             End If
                                         Next
-                                        If MyCount = 0 Then
+                                        If MyCount = 0 AndAlso MyFound Then
                                             Me.SetTextCallByPosition(MyNewRow.Index, MyCol, FormatNumber(0, 0, TriState.True, TriState.False, TriState.True))
-                                        Else
+                                        ElseIf MyCount <> 0 Then
                                             Me.SetTextCallByPosition(MyNewRow.Index, MyCol, FormatNumber(MyCount, 0, TriState.True, TriState.False, TriState.True))
                                         End If
                                     End If
@@ -570,10 +572,12 @@ Partial Public Class AdomdPivotTable
                                 For MyCol As Integer = MyColStart To Me.Cols.Count - 1
                                     If Me.Cols(MyCol).UserData Is Nothing Then
                                         MyCount = 0
+                                        Dim MyFound As Boolean = False
                                         For MyRow As Integer = MyRowStart To Me.Rows.Count - 1
                                             If Me.Rows(MyRow).UserData Is Nothing Then
                                                 MyMeasure2 = CType(Me.PivotMeasure(MyRow, MyCol), PivotMeasure)
                                                 If Not MyMeasure2 Is Nothing AndAlso Object.Equals(MyMeasure.UniqueName, MyMeasure2.UniqueName) Then
+                                                    MyFound = True
                                                     myValue = Me(MyRow, MyCol)
                                                     If Not myValue Is Nothing Then
                                                         MyCount += 1
@@ -581,9 +585,9 @@ Partial Public Class AdomdPivotTable
                                                 End If
                                             End If
                                         Next
-                                        If MyCount = 0 Then
+                                        If MyCount = 0 AndAlso MyFound Then
                                             Me.SetTextCallByPosition(MyNewRow.Index, MyCol, FormatNumber(0, 0, TriState.True, TriState.False, TriState.True))
-                                        Else
+                                        ElseIf MyCount <> 0 Then
                                             Me.SetTextCallByPosition(MyNewRow.Index, MyCol, FormatNumber(MyCount, 0, TriState.True, TriState.False, TriState.True))
                                         End If
                                     End If
