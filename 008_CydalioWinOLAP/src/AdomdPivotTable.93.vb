@@ -205,6 +205,7 @@ Partial Public Class AdomdPivotTable
                         End If
                     End If
                 Catch ex As Exception
+                    Throw
                 End Try
             End If
         Next
