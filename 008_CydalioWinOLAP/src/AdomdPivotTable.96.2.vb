@@ -14,6 +14,7 @@ Partial Public Class AdomdPivotTable
         Dim MyIsSingleColumn As Boolean
         Dim MyNoDataError As ApplicationError
         Dim i As Integer
+        Dim MyPreviousCellSet As CellSet = mvarCellSet
 
         ' Raised before any check, so listeners hear of the snapshot rebuild even when the result
         ' is then rejected.
@@ -27,6 +28,7 @@ Partial Public Class AdomdPivotTable
             If MyCellSet Is Nothing Then
                 'Display error message
                 OnPropertyChanged(Me, PivotTableEvents.OnError, IIf(MyLastError Is Nothing, Nothing, MyLastError))
+                Exit Sub
             End If
 
             'Check if there is any cell to display
@@ -84,6 +86,12 @@ Partial Public Class AdomdPivotTable
 
             Exit Sub
         Catch ex As Exception
+            If mvarCellSet IsNot MyPreviousCellSet Then
+                mvarCellSet = MyPreviousCellSet
+                MyNoDataError = New ApplicationError(ErrorTypeEnum.InformationError, ErrorSeverityEnum.Warning, 65535, ex.Message, Me.GetType.Name, "OnExecutionCompleted")
+                MyNoDataError.ErrorSource = ErrorSourceEnum.Application
+                OnPropertyChanged(Me, PivotTableEvents.OnError, MyNoDataError)
+            End If
         End Try
     End Sub
 #End Region
