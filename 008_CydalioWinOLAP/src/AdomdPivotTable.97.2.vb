@@ -12,7 +12,7 @@ Partial Public Class AdomdPivotTable
             ' Without a snapshot table there is nothing to link or compare.
             Dim smt As SmartTable = Me.GetSmartTableFromCellset(True)
             If smt Is Nothing Then
-                Return
+                Exit Try
             End If
 
             'Prepare snapshot grid
@@ -95,10 +95,10 @@ Partial Public Class AdomdPivotTable
 
             'Both grids must have the same layout.
             If SnapShotFixedRows <> PivotFixedRows Then
-                Return
+                Exit Try
             End If
             If SnapShotFixedCols <> PivotFixedCols Then
-                Return
+                Exit Try
             End If
 
             'Match the pivot cells with the snapshot cells.
