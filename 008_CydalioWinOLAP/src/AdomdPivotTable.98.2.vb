@@ -195,6 +195,7 @@ Partial Public Class AdomdPivotTable
 
         Catch ex As Exception
             Grid.EndUpdate()
+            Throw
         Finally
             Grid.EndUpdate()
         End Try
