@@ -121,7 +121,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                 Next
                 If Not ColAxe Is Nothing Then
                     With GetSmartTableFromCellset
-                        If FixedRows > 0 Then
+                        If FixedRows > 0 AndAlso FixedColumns > 0 Then
                             ' Axis 1 hierarchy captions go in the last header row, over the
                             ' corner cells written above.
                             For mvarSize = 0 To ColAxe.[Set].Hierarchies.Count - 1
@@ -289,9 +289,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
                     Next
                 End If
             End With
-            Me.Grid.EndUpdate()
         Catch ex As Exception
-            Me.Grid.EndUpdate()
         Finally
             Me.Grid.EndUpdate()
         End Try
