@@ -34,10 +34,10 @@ Partial Public Class AdomdPivotTable
           ' Update the property rules settings 
           For Each rule As Cydalio.Olap.Data.IconSetFormattingRule In TryCast(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, System.Collections.Generic.List(Of Cydalio.Olap.Data.IconSetFormattingRule))
             If rule.Type = Cydalio.Olap.Data.IconSetsRuleTypeEnum.Number Then
-              If MyCell.Value2 >= rule.Value1 Then
-                Exit For
-              ElseIf MyCell.Value2 > rule.Value1 Then
+              If MyCell.Value2 > rule.Value1 Then
                 Me.SetDataBarCellIcon(MyCell, rule.Index, Me.Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule))
+                Exit For
+              ElseIf MyCell.Value2 >= rule.Value1 Then
                 Exit For
               End If
             Else
@@ -93,7 +93,7 @@ Partial Public Class AdomdPivotTable
         For Each rule As Cydalio.Olap.Data.IconSetFormattingRule In TryCast(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, System.Collections.Generic.List(Of Cydalio.Olap.Data.IconSetFormattingRule))
           If rule.Type = Cydalio.Olap.Data.IconSetsRuleTypeEnum.Number Then
             If MyCell.Value2 >= rule.Value1 Then
-              Me.SetDataBarCellIcon(MyCell, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule), rule.Index)
+              Me.SetDataBarCellIcon(MyCell, rule.Index, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule))
               Exit For
             ElseIf MyCell.Value2 > rule.Value1 Then
               Exit For
@@ -102,7 +102,7 @@ Partial Public Class AdomdPivotTable
             If MyCell.Value2 >= rule.Value1 * total * 0.01 Then
               ' As above, a match does not end the loop, so a later matching rule overrides this
               ' icon.
-              Me.SetDataBarCellIcon(MyCell, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule), rule.Index)
+              Me.SetDataBarCellIcon(MyCell, rule.Index, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule))
             ElseIf MyCell.Value2 > rule.Value1 * total * 0.01 Then
               Exit For
             End If
@@ -116,10 +116,10 @@ Partial Public Class AdomdPivotTable
         For Each rule As Cydalio.Olap.Data.IconSetFormattingRule In TryCast(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, System.Collections.Generic.List(Of Cydalio.Olap.Data.IconSetFormattingRule))
           If rule.Type = Cydalio.Olap.Data.IconSetsRuleTypeEnum.Number Then
             If CType(MyCell, Cydalio.Olap.Data.IconSetCell).PercentageValue >= rule.Value1 Then
-              Me.SetDataBarCellIcon(MyCell, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule), rule.Index)
+              Me.SetDataBarCellIcon(MyCell, rule.Index, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule))
               Exit For
             ElseIf MyCell.Value2 > rule.Value1 Then
-              Me.SetDataBarCellIcon(MyCell, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule), rule.Index)
+              Me.SetDataBarCellIcon(MyCell, rule.Index, Program.XMLProperties.DataBarIndex(Me.GetRowsEditor.Cells(MyCell.Node.RowIndex).FormattingIconSetRules, rule))
             End If
           Else
             If MyCell.Value2 > rule.Value2 * total * 0.01 Then
