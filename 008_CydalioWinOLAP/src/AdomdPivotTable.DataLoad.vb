@@ -74,7 +74,7 @@ Partial Public Class AdomdPivotTable
                     For CurrentColIndex1 = 0 To PivotSettings.ColumnMaxAuto - 1
                         CurrentRowIndex = RowIndex
                         For CurrentRowIndex1 = 0 To PivotSettings.RowMaxAuto - 1
-                            Cell = CType(mvarCellSet(CurrentRowIndex1), Microsoft.AnalysisServices.AdomdClient.Cell)
+                            Cell = CType(mvarCellSet(CurrentColIndex1 * PivotSettings.RowMaxAuto + CurrentRowIndex1), Microsoft.AnalysisServices.AdomdClient.Cell)
                             SetExtendedGridCellValue(CurrentColIndex, CurrentRowIndex, GetCellValueInString(Cell, FiscalMonth))
                             ' The measure is looked up by grid position, so it is found only after
                             ' the grid indexes have been advanced for this cell.
@@ -96,7 +96,7 @@ Partial Public Class AdomdPivotTable
                     ' with the default style. With one measure, every cell belongs to that
                     ' measure. With several, the measure is looked up from each cell's grid
                     ' position.
-                    MeasureCount = PivotSettings.MeasureCollection.Count
+                    MeasureCount = If(PivotSettings.MeasureCollection Is Nothing, 0, PivotSettings.MeasureCollection.Count)
                     CurrentColIndex = ColIndex
                     If MeasureCount = 0 Then
                         For CurrentColIndex1 = 0 To PivotSettings.ColumnMaxAuto - 1
@@ -150,7 +150,7 @@ Partial Public Class AdomdPivotTable
                                     ' A KPI icon is shown only when the measure has a KPI and its
                                     ' own entry in DataStyleCollection. The 32-pixel list is used
                                     ' whenever it exists; otherwise the 16-pixel list is used.
-                                    If Measure IsNot Nothing AndAlso Measure.MeasureKPI IsNot Nothing AndAlso Cell.Value IsNot Nothing Then
+                                    If Measure IsNot Nothing AndAlso Measure.MeasureKPI IsNot Nothing AndAlso Cell IsNot Nothing AndAlso Cell.Value IsNot Nothing Then
                                         If DataStyleCollection(Measure.Name) IsNot Nothing Then
                                             If KpiImageList32 IsNot Nothing Then
                                                 ImageIndex = -1
