@@ -15,8 +15,8 @@ Partial Public Class AdomdPivotTable
         Dim cell As StaticCell
         Dim StaticMeasure As PivotMeasure
         Dim rect As Rectangle
-        Dim valueFont As Font
-        Dim valueFormat As StringFormat
+        Dim valueFont As Font = Nothing
+        Dim valueFormat As StringFormat = Nothing
         Dim valueTop As Integer
         Dim valueRect As RectangleF
         Dim fcvInfo As Object
@@ -32,6 +32,7 @@ Partial Public Class AdomdPivotTable
                 ' Background and border are drawn first, so the trend fill and the text below are
                 ' painted over them.
                 e.DrawCell(DrawCellFlags.Background Or DrawCellFlags.Border)
+                Try
                 Select Case Me.ShowSnapShots
 
                     Case SnapshotViews.ValueAndSnapShot
@@ -85,6 +86,7 @@ Partial Public Class AdomdPivotTable
                         End If
                         ' The second line always uses the style's fore colour, whatever the trend,
                         ' on top of any trend fill.
+                        valueFont.Dispose()
                         valueFont = New Font(cs.Font, FontStyle.Regular)
                         ' The upper rect is rect.Height / 2 high as a floating value, but this top
                         ' is rounded with CInt, which rounds halves to even. For a 21-pixel cell
@@ -99,8 +101,8 @@ Partial Public Class AdomdPivotTable
                             ' InvalidCastException.
                             e.Graphics.DrawString(CType(cell.SnapShotCell, StaticCell).FCV, valueFont, foreBrush, valueRect, valueFormat)
                         End Using
-                        ' Handled is set and the Sub exits here so the DrawCell(Content) call at
-                        ' the end cannot paint the grid's own text over the custom drawing.
+                        ' Handled is set and the Sub exits here so the DrawCell call at the end
+                        ' cannot paint the grid's own text over the custom drawing.
                         e.Handled = True
                         Exit Sub
 
@@ -146,6 +148,7 @@ Partial Public Class AdomdPivotTable
                                 e.Graphics.DrawString(CType(cell.SnapShotCell, StaticCell).FCV, valueFont, foreBrush, valueRect, valueFormat)
                             End Using
                         End If
+                        valueFont.Dispose()
                         valueFont = New Font(cs.Font, FontStyle.Regular)
                         valueTop = rect.Top + CInt(rect.Height / 2)
                         valueRect = New RectangleF(rect.Left, valueTop, rect.Width, rect.Height / 2)
@@ -386,13 +389,17 @@ Partial Public Class AdomdPivotTable
                         e.Handled = True
                         Exit Sub
                 End Select
+                Finally
+                    If valueFont IsNot Nothing Then valueFont.Dispose()
+                    If valueFormat IsNot Nothing Then valueFormat.Dispose()
+                End Try
             End If
         End If
         ' This is reached for values that are not exactly a StaticCell, for a StaticCell without a
-        ' snapshot, and for a ShowSnapShots value that has no case above. Only the content is
-        ' drawn here. In the snapshot case the background and border were already drawn before the
-        ' Select.
-        e.DrawCell(DrawCellFlags.Content)
+        ' snapshot, and for a ShowSnapShots value that has no case above. The whole cell is
+        ' drawn here. In the snapshot case this repaints the background and border already drawn
+        ' before the Select.
+        e.DrawCell(DrawCellFlags.All)
         e.Handled = True
     End Sub
 
