@@ -49,7 +49,7 @@ Partial Public Class AdomdPivotTable : Inherits PivotTable
       Select Case mvarCellSet.Axes.Count
         Case 0
           SetData(Me.TopRow, Me.LeftCol, "Error")
-          SetCellStyle(curRowIndex, curColIndex, style)
+          SetCellStyle(Me.TopRow, Me.LeftCol, style)
         Case 1
           curRowIndex = curFixedCellRowIndex
           For i = 0 To Me.PivotLayout.RowCount - 1
