@@ -158,6 +158,7 @@ Partial Public Class AdomdPivotTable
                     End Select
             End Select
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
