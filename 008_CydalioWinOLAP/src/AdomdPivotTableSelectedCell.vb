@@ -39,8 +39,6 @@ Public Class AdomdPivotTableSelectedCell
 
         Try
 
-            PrepareTableStyles(MyPivotTable)
-
             'Reset rows
             Me.Rows.Count = 0
             Me.Rows.Fixed = 0
@@ -54,6 +52,7 @@ Public Class AdomdPivotTableSelectedCell
 
             'Set empty area color
             Me.Styles.Clear()
+            PrepareTableStyles(MyPivotTable)
             Me.Styles.EmptyArea.BackColor = SkinColorConstants.TableEmptyAreaBackColor(Me.ColorSchema)
 
             'Re-set Grid Options
@@ -161,10 +160,11 @@ Public Class AdomdPivotTableSelectedCell
 
         Catch ex As Exception
             Dim MyException As Exception = ex
+            Throw
+        Finally
+            ' Still reached after an exception, before it passes to the caller.
+            EndUpdate()
         End Try
-
-        ' Still reached after an exception, because the Catch does not rethrow.
-        EndUpdate()
 
     End Sub
 
