@@ -178,8 +178,8 @@ Partial Public Class AdomdPivotTable
                             ' set the measure name in the header rows
                             For r As Integer = Me.HeaderRowStart To nRowStart - 1
                                 Me.SetData(r, oCol.Index, oMeasure.Name & " (Max)")
-                                ' These header cells copy the style of the column to their left.
-                                Me.SetCellStyle(r, oCol.Index, Me.GetCellStyle(r, oCol.Index - 1))
+                                ' These header cells take the column header style.
+                                Me.SetCellStyle(r, oCol.Index, HeaderStyle)
                             Next
 
                             If nRowStart - Me.HeaderRowStart > 1 Then
