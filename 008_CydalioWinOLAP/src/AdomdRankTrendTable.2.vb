@@ -125,7 +125,6 @@ Partial Public Class AdomdRankTrendTable
                                         rankMax = member.Results(rsc).TargetRank
                                     End If
                                 Next
-                                sparkline.Draw(rankValues, rect, e.Graphics)
 
                                 ' Both series share one scale
                                 If sparkline IsNot Nothing Then
