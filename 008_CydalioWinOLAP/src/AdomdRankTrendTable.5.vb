@@ -34,6 +34,7 @@ Partial Public Class AdomdRankTrendTable
 
             If MyCellSet Is Nothing Then
                 Me.OnPropertyChanged(Me, RankTrendTableEvents.ExecutionFailed, IIf(MyLastError Is Nothing, Nothing, MyLastError))
+                Exit Sub
             End If
 
             If MyCellSet.Axes Is Nothing Then
@@ -82,6 +83,8 @@ Partial Public Class AdomdRankTrendTable
             mvarIsDisplayAvailable = True
 
         Catch exp As Exception
+            Me.RankTrends.Members.Clear()
+            Me.OnPropertyChanged(Me, RankTrendTableEvents.ExecutionFailed, Nothing)
         End Try
 
     End Sub
