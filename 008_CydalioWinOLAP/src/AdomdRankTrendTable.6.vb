@@ -47,7 +47,8 @@ Partial Public Class AdomdRankTrendTable
         OnPropertyChanged(Me, RankTrendTableEvents.RanksCalculated, Nothing)
         OnPropertyChanged(Me, RankTrendTableEvents.GridDrawing, Nothing)
 
-        ' Redraw is resumed outside the Try, so the grid is redrawn even when drawing fails.
+        ' Redraw is resumed after the Try, and also before a drawing error is passed on, so the
+        ' grid is redrawn even when drawing fails.
         SuspendGridRedraw()
         GridCommon.ClearGrid(Me)
         mvarIsDrawn = False
@@ -291,6 +292,8 @@ Partial Public Class AdomdRankTrendTable
             Next
 
         Catch ex As Exception
+            ResumeGridRedraw()
+            Throw
         End Try
 
         ResumeGridRedraw()
