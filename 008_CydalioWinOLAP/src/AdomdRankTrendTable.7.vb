@@ -30,7 +30,7 @@ Partial Public Class AdomdRankTrendTable
         ' Redraw stays suspended until EndUpdate below, so the two calls must stay paired.
         Call Me.BeginUpdate()
 
-        ' Any exception ends the Try early, and EndUpdate and GridPrepared still run after it.
+        ' Any exception ends the Try early; EndUpdate still runs and the exception goes on to the caller.
         Try
             mvarIsDrawn = False
 
@@ -168,10 +168,10 @@ Partial Public Class AdomdRankTrendTable
             Next
 
         Catch ex As Exception
-
+            Throw
+        Finally
+            Call Me.EndUpdate()
         End Try
-
-        Call Me.EndUpdate()
 
         OnPropertyChanged(Me, RankTrendTableEvents.GridPrepared, Nothing)
 
