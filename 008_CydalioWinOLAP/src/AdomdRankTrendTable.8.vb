@@ -773,6 +773,7 @@ Partial Public Class AdomdRankTrendTable
         ' mvarRSData is replaced only here, after every required collection is present. Any
         ' earlier return leaves the previous value in place.
         mvarRSData = MyRSData
+        MethodAns = True
 
         ' These run in this order, properties then formats then layout. An exception in one
         ' skips those after it, but it does not undo mvarRSData.
