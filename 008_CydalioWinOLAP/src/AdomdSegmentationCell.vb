@@ -135,7 +135,7 @@ Partial Public Class AdomdSegmentationCell
 
     Public ReadOnly Property FormattedValue() As String Implements ISegmentationCell.FormattedValue
         Get
-            FormattedValue = FormatNumber((Value * 100), 2, TriState.True, TriState.False, TriState.True) & "%"
+            FormattedValue = FormatNumber(Value, 2, TriState.True, TriState.False, TriState.True)
         End Get
     End Property
 
