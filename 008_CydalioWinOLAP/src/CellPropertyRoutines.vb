@@ -453,6 +453,8 @@ Public Class CellPropertyRoutines
 
         End Select
 
+        PrepareMeasureDataType = CType(MyMeasure.DataType, System.Data.DbType)
+
     End Function
 
 End Class
