@@ -86,10 +86,10 @@ Partial Public Class CurrentMemberGraph
 
                     RankTrend = Me.RankTrend
 
-                    If RankTrend Is Nothing Then Exit Sub
-                    If RankTrend.Analysis Is Nothing Then Exit Sub
-                    If RankTrend.Analysis.TimePeriods Is Nothing Then Exit Sub
-                    If RankTrend.Analysis.Members Is Nothing Then Exit Sub
+                    If RankTrend Is Nothing Then Exit Select
+                    If RankTrend.Analysis Is Nothing Then Exit Select
+                    If RankTrend.Analysis.TimePeriods Is Nothing Then Exit Select
+                    If RankTrend.Analysis.Members Is Nothing Then Exit Select
 
                     p = Nothing
 
@@ -110,11 +110,11 @@ Partial Public Class CurrentMemberGraph
 
                         ' This only rejects an empty list. iCurrent must still be below
                         ' TimeValues.Count.
-                        If p.TimeValues.Count <= 0 Then Exit Sub
+                        If p.TimeValues.Count <= 0 Then Exit Select
 
                         Dim tmember As IRSTimeMember = p.TimeValues(iCurrent)
 
-                        If tmember Is Nothing Then Exit Sub
+                        If tmember Is Nothing Then Exit Select
 
                         HTML = HTML & "<table><tr><td><parm><img src='res://Member'></parm></td>"
                         HTML = HTML & "<td><parm></parm></td>"
