@@ -103,7 +103,7 @@ Partial Public Class CurrentMemberGraph
                 HasThresholdValue = MySimulation.LimitD > 0
                 If HasThresholdValue Then
                     mAlarmZone = CType(Me.ChartArea.PlotArea.AlarmZones.AddNewZone(), AlarmZone)
-                    mAlarmZone.Name = "Zone C"
+                    mAlarmZone.Name = "Zone D"
                     mAlarmZone.Visible = True
                     mAlarmZone.HatchStyle = Drawing2D.HatchStyle.Percent25
                     mAlarmZone.ForeColor = Color.Black
@@ -395,7 +395,7 @@ Partial Public Class CurrentMemberGraph
                 HasThresholdValue = MySimulation.LimitH > 0
                 If HasThresholdValue Then
                     mAlarmZone = CType(Me.ChartArea.PlotArea.AlarmZones.AddNewZone(), AlarmZone)
-                    mAlarmZone.Name = "Zone G"
+                    mAlarmZone.Name = "Zone H"
                     mAlarmZone.Visible = True
                     mAlarmZone.HatchStyle = Drawing2D.HatchStyle.Percent25
                     mAlarmZone.ForeColor = Color.Black
