@@ -68,7 +68,7 @@ Partial Public Class CurrentMemberGraph
         AZone.ForeColor = Color.Transparent
         AZone.BackColor = aColorGen.LastColor
         AZone.LowerExtent = 0
-        AZone.UpperExtent = MySegementationSummary.AverageC
+        AZone.UpperExtent = MySegementationSummary.AverageA + MySegementationSummary.AverageB + MySegementationSummary.AverageC
     End Sub
 
 
