@@ -187,6 +187,7 @@ Partial Public Class CurrentMemberGraph
             RefreshGraph()
 
         Catch ex As Exception
+            Throw
         End Try
 SkipData2:
     End Sub
