@@ -68,10 +68,11 @@ Partial Public Class CurrentMemberGraph
             Next
 
         Catch ex As Exception
+            Throw
         End Try
 
-        ' Runs even when filling above throws, because the exception is discarded, so the
-        ' chart shows whatever was filled before the failure.
+        ' Runs only when filling above succeeds; a failure is passed on to the caller
+        ' instead of being shown as partial data.
         SetChartType()
         SetAxes()
         SetLegend()
