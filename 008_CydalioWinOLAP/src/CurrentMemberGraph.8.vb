@@ -43,8 +43,8 @@ Partial Public Class CurrentMemberGraph
             Exit Sub
         End If
 
-        ' Any exception inside this block is caught and dropped, and the button set-up below
-        ' still runs, so the chart can be left partly filled.
+        ' Any exception inside this block is caught and written to the trace output, and the
+        ' button set-up below still runs, so the chart can be left partly filled.
         Try
             i = 0
             DataCount = 0
@@ -114,6 +114,7 @@ Partial Public Class CurrentMemberGraph
                 End If
             Next
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("InitialiseRankTrend failed: " & ex.ToString())
         End Try
 
         ' Not reached when the data check above exits early.
@@ -269,6 +270,7 @@ Partial Public Class CurrentMemberGraph
             InitialiseParetoButtons()
 
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("InitialiseTrendRank failed: " & ex.ToString())
         End Try
     End Sub
 
