@@ -140,7 +140,7 @@ Partial Public Class CurrentMemberGraph
                 Next
 
                 ' If no member is marked current, the first member is shown instead.
-                If RSTableMember = Nothing Then
+                If RSTableMember = Nothing AndAlso RankTrendList.TimeRankTable.Members.Count > 0 Then
                     RSTableMember = DirectCast(RankTrendList.TimeRankTable.Members(0), Cydalio.BIAnalysis.RankStability.RSMember)
                 End If
 
