@@ -313,6 +313,10 @@ Public Class RSMember
                     End If
                 End Using
             Catch ex As Exception
+                ' When the forecast cannot be read, the trend values are marked as unavailable.
+                For j = 0 To Me.RSTimeMembers.Count - 1
+                    Me.RSTimeMembers(j).TrendData = Double.NaN
+                Next j
             End Try
         End If
     End Sub
