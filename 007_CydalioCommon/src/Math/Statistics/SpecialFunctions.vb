@@ -68,7 +68,7 @@ Namespace Math.Statistics
 
 			sum = 0.0
 			factor = System.Math.Pow(X, A) * System.Math.Pow(1.0 - X, B)
-			factor /= A * Beta(X, B)
+			factor /= A * Beta(A, B)
 
 			For ik = 0 To MAX_ITERATIONS
 				denom = Beta(A + B, ik + 1)
