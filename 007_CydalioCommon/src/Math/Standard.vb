@@ -41,16 +41,8 @@ Namespace Math
         ''' <param name="InputValue">Input value, in radians</param>
         ''' <returns>Angle, in radians</returns>
         Public Shared Function ACos(ByRef InputValue As Double) As Double
-            Dim ReturnValue As Double
-            ' At exactly ±1 the square root below is zero, and this branch keeps that division
-            ' from running. For |InputValue| above 1, Sqrt receives a negative number and gives
-            ' NaN.
-            If Abs(InputValue) <> 1 Then
-                ReturnValue = PI / 2 - Atan(InputValue / Sqrt(1 - InputValue * InputValue))
-            Else
-                ReturnValue = PI / 2 - PI / 2 * Sign(InputValue)
-            End If
-            Return ReturnValue
+            ' ArcCos(x) = PI / 2 - ArcSin(x); for |InputValue| above 1 the result is NaN.
+            Return PI / 2 - ASin(InputValue)
         End Function
 
         ''' <summary>
@@ -271,21 +263,9 @@ Namespace Math
         ''' <param name="InputValue">Input value, in radians</param>
         ''' <returns>Angle, in radians</returns>
         Public Shared Function ASec(ByRef InputValue As Double) As Double
-            Dim ReturnValue As Double
-            Dim blnLocalIF As Boolean
-            ' At ±1 the square root below is zero. An input of 0, or |InputValue| between 0 and 1,
-            ' makes Sqrt receive a negative value and gives NaN.
-            If Abs(InputValue) <> 1 Then
-                blnLocalIF = True
-            Else
-                blnLocalIF = False
-            End If
-            If blnLocalIF Then
-                ReturnValue = PI / 2 - Atan(1 / (InputValue * Sqrt(1 - 1 / (InputValue * InputValue))))
-            Else
-                ReturnValue = PI / 2 - PI / 2 * Sign(InputValue)
-            End If
-            Return ReturnValue
+            ' ArcSec(x) = PI / 2 - ArcCosec(x); an input of 0, or |InputValue| between 0 and 1,
+            ' gives NaN.
+            Return PI / 2 - ACosec(InputValue)
         End Function
 
         ''' <summary>

@@ -47,16 +47,10 @@ Public Class Utilities
     End Function
 
     Public Shared Function RoundNumber(ByRef RoundN As Double, Optional ByVal Decimals As Integer = 2) As Double
-        Try
-            Dim factor As Double = System.Math.Pow(10, Decimals)
-            Dim t As Double = 0
-            ' Math.Round rounds halves to even, e.g. 1.125 with Decimals = 2 gives 112.5, then 112, then
-            ' 1.12.
-            t = System.Math.Round(RoundN * factor) / factor
-            Return t
-        Catch ex As Exception
-            Throw
-        End Try
+        Dim factor As Double = System.Math.Pow(10, Decimals)
+        ' Math.Round rounds halves to even, e.g. 1.125 with Decimals = 2 gives 112.5, then 112, then
+        ' 1.12.
+        Return System.Math.Round(RoundN * factor) / factor
 
     End Function
 

@@ -110,7 +110,7 @@ Namespace Math.NumericLibrary1
         ''' Regularized upper incomplete gamma Q(A,X) from its continued fraction (modified Lentz),
         ''' used when X is at least A+1.
         ''' </summary>
-        Friend Shared Function UpperIncompleteGammaFraction(ByVal A As Double, ByVal X As Double) As Double
+        Private Shared Function UpperIncompleteGammaFraction(ByVal A As Double, ByVal X As Double) As Double
             Dim b As Double = X + 1 - A
             Dim c As Double = Double.MaxValue
             Dim d As Double = 1 / b

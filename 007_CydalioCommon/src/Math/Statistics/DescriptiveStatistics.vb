@@ -1629,7 +1629,6 @@ Namespace Math.Statistics
         Dim Ctr2 As Integer
         Dim Frequency() As Integer
         Dim IsEqual As Boolean
-        Dim CtrLast As Integer
         Dim StartRange As Double
         Dim HighValue As Double
         Dim RangeSize As Double
@@ -1658,7 +1657,6 @@ Namespace Math.Statistics
         RangeSize = (mvarMaximum - mvarMinimum) / mvarRangeCount
         StartRange = mvarMinimum
         StopRange = mvarMinimum + RangeSize
-        IsEqual = False
 
         ' Now add to the the values if they pass the litmus test only
         For Ctr2 = 0 To mvarRangeCount - 1
@@ -1682,11 +1680,6 @@ Namespace Math.Statistics
                     IsCounting = Not (IsEqual And Ctr2 > 0)
                     If IsCounting = True Then
                         FrequencyCount = FrequencyCount + 1
-                    End If
-
-                    IsEqual = mvarValuesY(Ctr1) = StopRange
-                    If IsEqual = True Then
-                        CtrLast = Ctr2
                     End If
                 End If
 

@@ -139,30 +139,7 @@ Namespace Math.Statistics
 		End Function
 
 		Public Shared Function Binomial(ByVal N As Integer, ByVal K As Integer) As Double
-
-			If K = 0 Then
-				Return 1.0
-			ElseIf K = 1 Then
-				Return CDbl(N)
-			ElseIf K = N Then
-				Return 1.0
-			ElseIf K = N + 1 Then
-				' Choosing N + 1 items from N is impossible, so the result is 0.
-				Return 0.0
-			ElseIf K = 2 Then
-				Return (CDbl(N - 1) * N) / 2.0
-			ElseIf K = 3 Then
-				Return (CDbl(N - 2) * (N - 1) * N) / 6.0
-			ElseIf K = 4 Then
-				Return (CDbl(N - 3) * (N - 2) * (N - 1) * N) / 24.0
-			ElseIf K > N Then
-				Return 0.0
-			Else
-				' Rounding to the nearest integer removes the error of the log-space computation.
-				' For N = 10, K = 5: exp(ln 3628800 - 2 ln 120) = 252.
-				Return System.Math.Floor(0.5 + System.Math.Exp(LnFactorial(N) - LnFactorial(K) - LnFactorial(N - K)))
-			End If
-
+			Return NumericLibrary1.SpecialFunctions.Binomial(N, K)
 		End Function
 
 		''' <summary>
@@ -328,58 +305,11 @@ Namespace Math.Statistics
 		''' <param name="A">Order of the function.</param>
 		''' <param name="X">Upper limit of integration.</param>
 		''' <remarks>
-		''' Uses the power series expansion of the function, or for X at least A + 1 its
-		''' continued fraction.
+		''' Same as NumericLibrary1.SpecialFunctions.IncompleteGamma: the power series, or for X at
+		''' least A + 1 its continued fraction.
 		''' </remarks>
 		Public Shared Function GammaIncomplete(ByVal A As Double, ByVal X As Double) As Double
-
-			Dim bad As Boolean
-			Dim n As Integer
-			Dim k As Double
-			Dim sum As Double
-			Dim pn, ans As Double
-
-			' NaN arguments are propagated as the result
-			' -------------------------------------------------
-			bad = Double.IsNaN(A) Or Double.IsNaN(X) Or A <= 0.0 Or X < 0.0
-			If bad Then Return Double.NaN
-
-			' P(A, 0) = 0 and P(A, infinity) = 1 are returned directly. This keeps Log(X) out of
-			' the prefactor for these inputs.
-			If X = 0.0 Then Return 0.0
-
-			If Double.IsPositiveInfinity(X) Then Return 1.0
-
-			' From A + 1 upward the series needs too many terms, so 1 - Q(A, X) is used instead,
-			' Q from the continued fraction of the numeric library's incomplete gamma.
-			If X >= A + 1.0 Then Return 1.0 - NumericLibrary1.SpecialFunctions.UpperIncompleteGammaFraction(A, X)
-
-			' Compute the prefactor x^a e^-x / Gamma(a).
-			pn = System.Math.Exp(-X + A * System.Math.Log(X) - LnGamma(A))
-
-			' Calculate the sum of the expansion for gammaIncomplete.
-			ans = 1.0 / A
-			k = ans
-			sum = ans
-
-			For n = 1 To MAX_ITERATIONS
-
-				' Each term is the previous one times X / (A + n), giving X^n / (A (A+1) ...
-				' (A+n)) without computing powers or factorials.
-				k *= X / (A + n)
-				sum += k
-				' Double.Epsilon is the smallest positive subnormal, so the loop only exits early
-				' once a term underflows; otherwise all MAX_ITERATIONS terms are summed.
-				If System.Math.Abs(k) < Double.Epsilon Then
-
-					Return sum * pn
-
-				End If
-
-			Next
-
-			Return sum * pn
-
+			Return NumericLibrary1.SpecialFunctions.IncompleteGamma(A, X)
 		End Function
 
 		''' <summary>

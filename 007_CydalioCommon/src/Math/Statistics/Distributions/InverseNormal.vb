@@ -163,13 +163,7 @@ Namespace Math.Statistics.Distributions
             If D = True Then
                 C = System.Math.Sqrt(mvarScale / X)
                 B = (2 * mvarScale) / mvarLocation
-                ' Exp(B) goes beyond the Double range to infinity once 2*scale/location passes
-                ' about 709.
-                If Double.IsInfinity(System.Math.Exp(B)) Then
-                    A = SpecialFunctions.StdNormalCDF(C * ((X - mvarLocation) / mvarLocation)) + ReflectedTerm(B, C * ((X + mvarLocation) / mvarLocation))
-                Else
-                    A = SpecialFunctions.StdNormalCDF(C * ((X - mvarLocation) / mvarLocation)) + System.Math.Exp(B) * SpecialFunctions.StdNormalCDF(C * ((-X - mvarLocation) / mvarLocation))
-                End If
+                A = SpecialFunctions.StdNormalCDF(C * ((X - mvarLocation) / mvarLocation)) + ReflectedTerm(B, C * ((X + mvarLocation) / mvarLocation))
             Else
                 A = Double.NaN
             End If
@@ -185,11 +179,7 @@ Namespace Math.Statistics.Distributions
             If F = True Then
                 E = System.Math.Sqrt(B / X)
                 D = (2 * B) / A
-                If Double.IsInfinity(System.Math.Exp(D)) Then
-                    C = SpecialFunctions.StdNormalCDF(E * ((X - A) / A)) + ReflectedTerm(D, E * ((X + A) / A))
-                Else
-                    C = SpecialFunctions.StdNormalCDF(E * ((X - A) / A)) + System.Math.Exp(D) * SpecialFunctions.StdNormalCDF(E * ((-X - A) / A))
-                End If
+                C = SpecialFunctions.StdNormalCDF(E * ((X - A) / A)) + ReflectedTerm(D, E * ((X + A) / A))
             Else
                 C = Double.NaN
             End If
@@ -197,8 +187,11 @@ Namespace Math.Statistics.Distributions
         End Function
 
         Private Shared Function ReflectedTerm(ByVal B As Double, ByVal T As Double) As Double
-            ' Exp(B) * StdNormalCDF(-T) for large T, using the asymptotic tail series so that
-            ' Exp(B) is never formed on its own. Here T * T is at least 2 * B.
+            ' Exp(B) * StdNormalCDF(-T). Exp(B) goes beyond the Double range to infinity once B
+            ' (2*scale/location) passes about 709; then the asymptotic tail series for large T
+            ' is used, so that Exp(B) is never formed on its own. Here T * T is at least 2 * B.
+            Dim ExpB As Double = System.Math.Exp(B)
+            If Not Double.IsInfinity(ExpB) Then Return ExpB * SpecialFunctions.StdNormalCDF(-T)
             Dim R As Double = 1 / (T * T)
             Return System.Math.Exp(B - T * T / 2) / (T * System.Math.Sqrt(2 * System.Math.PI)) * (1 - R * (1 - 3 * R * (1 - 5 * R)))
         End Function
