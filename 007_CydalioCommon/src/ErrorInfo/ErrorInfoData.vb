@@ -250,7 +250,6 @@ Namespace ErrorInfo
       Dim strSeverityText As String
       Dim strTypeText As String
       Dim astrDescriptionParts() As String
-      Dim astrModuleNameParts() As String
       Dim i As Long
 
       strTypeText = String.Empty
@@ -285,10 +284,8 @@ Namespace ErrorInfo
           strSeverityText = "Catastrophic"
       End Select
 
-      ' A ModuleName or Description of Nothing is split as an empty string. Only the
-      ' description parts are used below. The module name is written whole,
-      ' pipes included.
-      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
+      ' A Description of Nothing is split as an empty string. The module name is written
+      ' whole, pipes included.
       astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append("Workstation name: " & Me.WorkstationName & vbCrLf)
@@ -343,8 +340,6 @@ Namespace ErrorInfo
 
       Dim strSeverityText As String
       Dim strTypeText As String
-      Dim astrDescriptionParts() As String
-      Dim astrModuleNameParts() As String
 
       strTypeText = String.Empty
       strSeverityText = String.Empty
@@ -374,9 +369,6 @@ Namespace ErrorInfo
         Case ErrorSeverityEnum.Catastrophic
           strSeverityText = "Catastrophic"
       End Select
-
-      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
-      astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append(vbTab & "<Workstation>" & vbCrLf & vbTab & vbTab & _
                 Me.WorkstationName & _
@@ -452,8 +444,6 @@ Namespace ErrorInfo
 
       Dim strSeverityText As String
       Dim strTypeText As String
-      Dim astrDescriptionParts() As String
-      Dim astrModuleNameParts() As String
 
       strTypeText = String.Empty
       strSeverityText = String.Empty
@@ -483,9 +473,6 @@ Namespace ErrorInfo
         Case ErrorSeverityEnum.Catastrophic
           strSeverityText = "Catastrophic"
       End Select
-
-      astrModuleNameParts = If(Me.ModuleName, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
-      astrDescriptionParts = If(Me.Description, String.Empty).Split(CChar(MESSAGE_PART_DELIMITER))
 
       sb.Append("<TR>" & vbCrLf)
       sb.Append("<TD>" & vbCrLf)

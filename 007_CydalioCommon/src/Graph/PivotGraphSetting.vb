@@ -219,40 +219,14 @@ Public Class PivotGraphSetting
 
     Public Property ItemName() As String
         Get
-            Dim mvarItemName As String = ""
-            Dim mvarIsNothing As Boolean
-
-            If (mvarItemRoot Is Nothing) Then
-                mvarItemName = ""
-            Else
-                mvarIsNothing = (mvarItemRoot.Attributes.Count <= 0)
-                If (Not mvarIsNothing) Then
-                    ' The attribute named "name" in lower case is read, wherever it stands.
-                    ' For example, <PivotGraphSetting id="1" name="Sales"> reads as "Sales".
-                    mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name") Is Nothing)
-                    If (Not mvarIsNothing) Then
-                        mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name").Value Is Nothing)
-                        If (Not mvarIsNothing) Then
-                            ' A name of only whitespace reads as "". A real name is returned
-                            ' untrimmed, so " Sales " stays " Sales ".
-                            mvarIsNothing = (mvarItemRoot.Attributes.ItemOf("name").Value.Trim() = "")
-                            If (Not mvarIsNothing) Then
-                                mvarItemName = CType(mvarItemRoot.Attributes.ItemOf("name").Value, String)
-                            Else
-                                mvarItemName = ""
-                            End If
-                        Else
-                            mvarItemName = ""
-                        End If
-                    Else
-                        mvarItemName = ""
-                    End If
-                Else
-                    mvarItemName = ""
-                End If
-            End If
-
-            Return mvarItemName
+            If mvarItemRoot Is Nothing Then Return ""
+            ' The attribute named "name" in lower case is read, wherever it stands.
+            ' For example, <PivotGraphSetting id="1" name="Sales"> reads as "Sales".
+            Dim name As String = mvarItemRoot.GetAttribute("name")
+            ' A missing name, or one of only whitespace, reads as "". A real name is returned
+            ' untrimmed, so " Sales " stays " Sales ".
+            If name Is Nothing OrElse name.Trim() = "" Then Return ""
+            Return name
         End Get
         Set(ByVal Value As String)
 

@@ -273,17 +273,8 @@ Namespace Network
             End If
         End Function
         Private Shared Function FriendlyDomainToLdapDomain(ByVal friendlyDomainName As Object) As String
-            Dim ldapDomain As String
-            Try
-                Dim objDomainContext As System.DirectoryServices.ActiveDirectory.DirectoryContext
-                objDomainContext = New DirectoryContext(DirectoryContextType.Domain, CStr(friendlyDomainName))
-                Dim domain As System.DirectoryServices.ActiveDirectory.Domain = System.DirectoryServices.ActiveDirectory.Domain.GetDomain(objDomainContext)
-                ldapDomain = domain.GetDirectoryEntry().Path
-
-            Catch ex As DirectoryServicesCOMException
-                Throw
-            End Try
-            Return ldapDomain
+            Dim objDomainContext As New DirectoryContext(DirectoryContextType.Domain, CStr(friendlyDomainName))
+            Return System.DirectoryServices.ActiveDirectory.Domain.GetDomain(objDomainContext).GetDirectoryEntry().Path
         End Function
 
         Private Shared Function EscapeLdapFilterValue(ByVal value As String) As String

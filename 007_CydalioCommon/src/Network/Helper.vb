@@ -209,8 +209,6 @@ Public Class Helper
     ''' <param name="DeviceName">String Containing name of the device to be checked eg "C"</param>
     ''' <returns>ShareTypeEnum containing the type of the device</returns>
     Public Shared Function IsSharedDevice(ByVal ServerName As String, ByVal DeviceName As String) As ShareTypeEnum
-        Dim ConvertedServerName() As Byte
-        Dim ConvertedDeviceName() As Byte
         Dim udtShareType As ShareTypeEnum
 
         If Not (Left(ServerName, 1) = "\" Or Left(ServerName, 2) = "\\") Then
@@ -218,8 +216,6 @@ Public Class Helper
             ServerName = "\\" & ServerName
         End If
         DeviceName = DeviceName.ToUpper()
-        ConvertedServerName = StringToByteArray(ServerName)
-        ConvertedDeviceName = StringToByteArray(DeviceName)
         udtShareType = ShareTypeEnum.ShareDisk
         If NetShareCheck(ServerName, DeviceName, udtShareType) = 0 Then
             IsSharedDevice = udtShareType
@@ -484,23 +480,6 @@ Public Class Helper
             Return ""
         End If
 
-    End Function
-
-    ' Converts a string into a byte array
-    Private Shared Function StringToByteArray(ByVal InputString) As Byte()
-        Dim i As Integer
-        ' The upper bound equals the length, so one extra trailing element stays zero after the
-        ' loop and ends the bytes like a C string.
-        Dim ReturnBytes(InputString.Length) As Byte
-        Dim TempStringChar As String
-        Dim TempByte As Byte
-        For i = 0 To InputString.Length - 1
-            TempStringChar = Mid(InputString, i + 1, 1)
-
-            TempByte = CByte(AscW(TempStringChar) And &HFF)
-            ReturnBytes(i) = TempByte
-        Next
-        Return ReturnBytes
     End Function
 
 End Class

@@ -152,11 +152,8 @@ Namespace Network
             Get
                 Dim strQualifiedName As String
                 If Not (Me.mvarDomain = "") Then
-                    If Not Me.mvarIsOnOtherNetwork Then
-                        strQualifiedName = Me.mvarDomain & "\" & Me.mvarServer
-                    Else
-                        strQualifiedName = "\\" & Me.mvarServer
-                    End If
+                    ' Only a found domain is kept, and it is never on another network.
+                    strQualifiedName = Me.mvarDomain & "\" & Me.mvarServer
                 Else
                     ' With no domain, the bare server name is used.
                     strQualifiedName = Me.mvarServer

@@ -128,23 +128,10 @@ Namespace Strings
         End Function
 
         Public Shared Function ConstructTcpURLForRemoting(ByVal PortNumber As Integer, ByVal ApplicationName As String) As String
-            Dim strURL As String
-            Dim strIP As String
-            Dim oIPs As IPHostEntry
-            Dim oAddress As IPAddress
             Try
-                ' The local machine name is always resolved to an address here. A lookup failure
-                ' returns "".
-                oIPs = Dns.GetHostEntry(GetCurrentMachineName)
-                oAddress = oIPs.AddressList(0)
-                strIP = oAddress.ToString
-                If oAddress.AddressFamily = AddressFamily.InterNetworkV6 Then strIP = String.Concat("[", strIP, "]")
-                strURL = "tcp://"
-                strURL = String.Concat(strURL, strIP, ":")
-                strURL = String.Concat(strURL, PortNumber.ToString, "/")
-                strURL = String.Concat(strURL, ApplicationName)
-                ConstructTcpURLForRemoting = strURL
-
+                ' The local machine name is always resolved to an address here. A lookup failure,
+                ' or a failure to read the machine name, returns "".
+                Return ConstructTcpURLForRemoting(GetCurrentMachineName, PortNumber, ApplicationName, True)
             Catch ex As Exception
                 ConstructTcpURLForRemoting = ""
             End Try
