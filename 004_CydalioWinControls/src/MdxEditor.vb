@@ -153,17 +153,13 @@ Public Class MdxEditor
             c = " "c
 
             ' Walks backwards past spaces only, so a tab or any other character before the cursor
-            ' makes the result False. The check position >= 0 lets offset 0 be read, and going
-            ' past it counts as line start.
+            ' makes the result False. The loop reads back to offset 0, and running out of
+            ' characters counts as line start.
             For l = 1 To caretOffset
 
                 Try
-                    If (position >= 0) Then
-                        c = Me.Text.Chars(position)
-                        position -= 1
-                    Else
-                        Return True
-                    End If
+                    c = Me.Text.Chars(position)
+                    position -= 1
                 Catch ex As Exception
 
                     Dim exceptionString As String = ""
@@ -725,13 +721,11 @@ Public Class MdxEditor
 
             bAllowed = toolTipAllowed
 
-            ' Assigning True detaches any attached hover handler before attaching it, so it is
-            ' attached only once. The constructor already assigns True once.
+            ' Any attached hover handler is detached first, so assigning True attaches it only
+            ' once. The constructor already assigns True once.
+            RemoveHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
             If (bAllowed) Then
-                RemoveHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
                 AddHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
-            Else
-                RemoveHandler Me.ActiveTextAreaControl.TextArea.MouseHover, AddressOf OnActiveTextAreaMouseHover
             End If
 
         End Set

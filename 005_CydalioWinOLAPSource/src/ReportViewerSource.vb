@@ -318,18 +318,11 @@ Public Class ReportViewerSource
 
             End Try
 
-            ' This is kept in its own Try so the document is still saved when writing either
-            ' node failed. SaveDocument returns False when the file cannot be written, and the
-            ' caller is told.
-            Try
-                If Not myReportViewer.SolutionFile.SaveDocument() Then
-                    Throw New System.IO.IOException("The report file could not be saved: " & myReportViewer.SolutionFile.FullName)
-                End If
-
-            Catch ex As System.Exception
-                Throw
-
-            End Try
+            ' The document is saved even when writing either node failed. SaveDocument returns
+            ' False when the file cannot be written, and the caller is told.
+            If Not myReportViewer.SolutionFile.SaveDocument() Then
+                Throw New System.IO.IOException("The report file could not be saved: " & myReportViewer.SolutionFile.FullName)
+            End If
 
         End If
 

@@ -392,15 +392,11 @@ Public Class WebBrowserSource
 
         End Try
 
-        ' Saving sits in its own Try so that a failed node update does not stop the save, and
-        ' a failed save (SaveDocument returns False) is passed on to the caller.
-        Try
-            If Not mySolution.SolutionFile.SaveDocument() Then
-                Throw New System.IO.IOException("The report file could not be saved: " & mySolution.SolutionFile.FullName)
-            End If
-        Catch ex As Exception
-            Throw
-        End Try
+        ' A failed node update does not stop the save, and a failed save (SaveDocument returns
+        ' False) is passed on to the caller.
+        If Not mySolution.SolutionFile.SaveDocument() Then
+            Throw New System.IO.IOException("The report file could not be saved: " & mySolution.SolutionFile.FullName)
+        End If
 
     End Sub
 

@@ -8,32 +8,14 @@ Public Class PivotGraphLabels
     ''' </summary>
     Public Overloads Function Add(ByVal MyCategory As PivotGraphLabel) As Integer
 
-        Dim Index As Integer
+        Dim Index As Integer = FindIndex(Function(c) c.Key.ToUpper.Equals(MyCategory.Key.ToUpper) AndAlso c.Index = MyCategory.Index)
 
-        If (Not CheckingExistingItem(MyCategory.Key, MyCategory.Index)) Then
+        If Index < 0 Then
             Insert(Count, MyCategory)
             Index = Count - 1
-        Else
-            Index = FindIndex(Function(c) c.Key.ToUpper.Equals(MyCategory.Key.ToUpper) AndAlso c.Index = MyCategory.Index)
         End If
 
         Return Index
-    End Function
-    Private Function CheckingExistingItem(ByVal Key As String, ByVal MyIndex As Integer) As Boolean
-        Dim Cancel As Boolean
-        Cancel = Count <= 0
-        If (Cancel) Then
-            Return False
-        End If
-
-        Dim MyCategory As PivotGraphLabel
-        For Each MyCategory In Me
-            Cancel = MyCategory.Key.ToUpper.Equals(Key.ToUpper) AndAlso MyCategory.Index = MyIndex
-            If (Cancel) Then
-                Return True
-            End If
-        Next
-        Return False
     End Function
     ''' <summary>
     ''' Matches on key alone, ignoring case and Index, so the first same-key label wins. Returns

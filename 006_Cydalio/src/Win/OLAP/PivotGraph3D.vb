@@ -508,16 +508,8 @@ Namespace Win.OLAP
         Public ReadOnly Property SourcePanelID() As String
             Get
                 
-                If Me.mvarOwner Is Nothing Then
-                    Return String.Empty
-                    
-                ElseIf Me.mvarOwner.GetType.BaseType Is GetType(PivotTable) Then
-                    Return DirectCast(Me.mvarOwner, PivotTable).PanelID
-                ElseIf Me.mvarOwner.GetType Is GetType(PivotTable) Then
-                    Return DirectCast(Me.mvarOwner, PivotTable).PanelID
-                Else
-                    Return String.Empty
-                End If
+                Dim MyTable As PivotTable = Me.PivotTable
+                Return If(MyTable Is Nothing, String.Empty, MyTable.PanelID)
             End Get
         End Property
         

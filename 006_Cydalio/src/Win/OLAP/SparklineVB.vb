@@ -830,29 +830,17 @@ Partial Public Class SparklineVB
                             End If
                         End Try
                     Else
-                        If lastPoint <> PointF.Empty AndAlso lastPoint.Y < point.Y Then
-                            Dim brush As SolidBrush
-                            brush = New SolidBrush(SparklineInfo.TrendUpColor)
-                            Try
-                                graphics.FillRectangle(brush, xPixel, 0.0F, _oneValueWidth, _chartheight / 2.0F)
-                            Finally
-                                If Not brush Is Nothing Then
-                                    brush.Dispose()
-                                End If
-                            End Try
-                        Else
-                            ' The first bar, flat steps, and any step after a (0,0) point are
-                            ' drawn as rising, in the top half.
-                            Dim brush As SolidBrush
-                            brush = New SolidBrush(SparklineInfo.TrendUpColor)
-                            Try
-                                graphics.FillRectangle(brush, xPixel, 0.0F, _oneValueWidth, _chartheight / 2.0F)
-                            Finally
-                                If Not brush Is Nothing Then
-                                    brush.Dispose()
-                                End If
-                            End Try
-                        End If
+                        ' Rising steps, the first bar, flat steps, and any step after a (0,0)
+                        ' point are drawn in the top half.
+                        Dim brush As SolidBrush
+                        brush = New SolidBrush(SparklineInfo.TrendUpColor)
+                        Try
+                            graphics.FillRectangle(brush, xPixel, 0.0F, _oneValueWidth, _chartheight / 2.0F)
+                        Finally
+                            If Not brush Is Nothing Then
+                                brush.Dispose()
+                            End If
+                        End Try
                     End If
                 End If
             End If
