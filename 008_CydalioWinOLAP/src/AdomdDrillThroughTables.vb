@@ -51,96 +51,92 @@ Partial Public Class AdomdDrillThroughTable
     ''' </summary>
     Public Overrides Sub ExecuteQuery()
 
-        Dim blnUpdating As Boolean = False
+        GridCommon.ClearGrid(Me)
 
-        Try
+        ' Every early exit here leaves an empty grid, because ClearGrid has already run.
+        If Me.Action.Cube Is Nothing Then Exit Sub
 
-            GridCommon.ClearGrid(Me)
+        If Me.Action.Cube.Database.ActiveConnection Is Nothing Then Exit Sub
 
-            ' Every early exit here leaves an empty grid, because ClearGrid has already run.
-            If Me.Action.Cube Is Nothing Then Exit Sub
+        Dim myAdomdDataReader As Microsoft.AnalysisServices.AdomdClient.AdomdDataReader
 
-            If Me.Action.Cube.Database.ActiveConnection Is Nothing Then Exit Sub
+        Dim strDrillthroughCommand As String = Me.Action.DrillthroughCommand(MaxRows)
+        If String.IsNullOrEmpty(strDrillthroughCommand) Then Exit Sub
 
-            Dim myAdomdDataReader As Microsoft.AnalysisServices.AdomdClient.AdomdDataReader
+        Dim intRow As Integer
 
-            Dim strDrillthroughCommand As String = Me.Action.DrillthroughCommand(MaxRows)
-            If String.IsNullOrEmpty(strDrillthroughCommand) Then Exit Sub
+        Dim myTable As DataTable
+        Dim dataRow As DataRow
+        Dim cols As C1.Win.C1FlexGrid.ColumnCollection
 
-            Dim intRow As Integer
+        Dim StyleHeaderRow As C1.Win.C1FlexGrid.CellStyle
+        Dim StyleHeaderCol As C1.Win.C1FlexGrid.CellStyle
+        Dim StyleData As C1.Win.C1FlexGrid.CellStyle
 
-            Dim myTable As DataTable
-            Dim dataRow As DataRow
-            Dim cols As C1.Win.C1FlexGrid.ColumnCollection
+        ' A separate connection is opened from the connection string, and ActiveConnection is
+        ' only checked for Nothing; Using closes it on every path.
+        Using myAdomdConnection As New Microsoft.AnalysisServices.AdomdClient.AdomdConnection
 
-            Dim StyleHeaderRow As C1.Win.C1FlexGrid.CellStyle
-            Dim StyleHeaderCol As C1.Win.C1FlexGrid.CellStyle
-            Dim StyleData As C1.Win.C1FlexGrid.CellStyle
+            With myAdomdConnection
+                .ConnectionString = Me.Action.Cube.Database.ConnectionString
+                .Open()
+            End With
 
-            ' A separate connection is opened from the connection string, and ActiveConnection is
-            ' only checked for Nothing; Using closes it on every path.
-            Using myAdomdConnection As New Microsoft.AnalysisServices.AdomdClient.AdomdConnection
+            Using myAdomdCommand As New Microsoft.AnalysisServices.AdomdClient.AdomdCommand(strDrillthroughCommand)
 
-                With myAdomdConnection
-                    .ConnectionString = Me.Action.Cube.Database.ConnectionString
-                    .Open()
+                With myAdomdCommand
+
+                    .CommandType = CommandType.Text
+                    ' A timeout of 0 lets a long drill-through run without limit.
+                    .CommandTimeout = 0
+                    .Connection = myAdomdConnection
+                    myAdomdDataReader = .ExecuteReader()
+
                 End With
 
-                Using myAdomdCommand As New Microsoft.AnalysisServices.AdomdClient.AdomdCommand(strDrillthroughCommand)
-
-                    With myAdomdCommand
-
-                        .CommandType = CommandType.Text
-                        ' A timeout of 0 lets a long drill-through run without limit.
-                        .CommandTimeout = 0
-                        .Connection = myAdomdConnection
-                        myAdomdDataReader = .ExecuteReader()
-
-                    End With
-
-                    If Not myAdomdDataReader Is Nothing Then
+                If Not myAdomdDataReader Is Nothing Then
 
 
-                        myTable = myAdomdDataReader.GetSchemaTable()
+                    myTable = myAdomdDataReader.GetSchemaTable()
 
-                        ' A result with no columns leaves the grid cleared by ClearGrid, with no
-                        ' header row.
-                        If Not myTable Is Nothing AndAlso Not myTable.Rows Is Nothing AndAlso myTable.Rows.Count > 0 Then
+                    ' A result with no columns leaves the grid cleared by ClearGrid, with no
+                    ' header row.
+                    If Not myTable Is Nothing AndAlso Not myTable.Rows Is Nothing AndAlso myTable.Rows.Count > 0 Then
 
-                            Me.PrepareTableStyles()
+                        Me.PrepareTableStyles()
 
-                            StyleHeaderRow = Me.Styles("FixedRowHeaderStyle")
-                            StyleHeaderCol = Me.Styles("FixedColumnHeaderStyle")
-                            StyleData = Me.Styles("DataStyle")
+                        StyleHeaderRow = Me.Styles("FixedRowHeaderStyle")
+                        StyleHeaderCol = Me.Styles("FixedColumnHeaderStyle")
+                        StyleData = Me.Styles("DataStyle")
 
-                            ' Styles are created only when missing, so later runs reuse the
-                            ' existing ones.
-                            If StyleHeaderRow Is Nothing Then
-                                StyleHeaderRow = Me.Styles.Add("FixedRowHeaderStyle")
-                                StyleHeaderRow.Font = New Font(MyBase.Font, FontStyle.Regular)
-                                StyleHeaderRow.BackColor = SystemColors.ControlLight
-                                StyleHeaderRow.ForeColor = SystemColors.ControlText
-                                StyleHeaderRow.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-                            End If
+                        ' Styles are created only when missing, so later runs reuse the
+                        ' existing ones.
+                        If StyleHeaderRow Is Nothing Then
+                            StyleHeaderRow = Me.Styles.Add("FixedRowHeaderStyle")
+                            StyleHeaderRow.Font = New Font(MyBase.Font, FontStyle.Regular)
+                            StyleHeaderRow.BackColor = SystemColors.ControlLight
+                            StyleHeaderRow.ForeColor = SystemColors.ControlText
+                            StyleHeaderRow.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
+                        End If
 
-                            If StyleHeaderCol Is Nothing Then
-                                StyleHeaderCol = Me.Styles.Add("FixedColumnHeaderStyle")
-                                StyleHeaderCol.Font = New Font(MyBase.Font, FontStyle.Regular)
-                                StyleHeaderCol.BackColor = SystemColors.ControlLight
-                                StyleHeaderCol.ForeColor = SystemColors.ControlText
-                                StyleHeaderCol.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
-                            End If
+                        If StyleHeaderCol Is Nothing Then
+                            StyleHeaderCol = Me.Styles.Add("FixedColumnHeaderStyle")
+                            StyleHeaderCol.Font = New Font(MyBase.Font, FontStyle.Regular)
+                            StyleHeaderCol.BackColor = SystemColors.ControlLight
+                            StyleHeaderCol.ForeColor = SystemColors.ControlText
+                            StyleHeaderCol.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
+                        End If
 
-                            If StyleData Is Nothing Then
-                                StyleData = Me.Styles.Add("DataStyle")
-                                StyleData.Font = New Font(MyBase.Font, FontStyle.Regular)
-                                StyleData.BackColor = Color.White
-                                StyleData.ForeColor = SystemColors.ControlText
-                                StyleData.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
-                            End If
+                        If StyleData Is Nothing Then
+                            StyleData = Me.Styles.Add("DataStyle")
+                            StyleData.Font = New Font(MyBase.Font, FontStyle.Regular)
+                            StyleData.BackColor = Color.White
+                            StyleData.ForeColor = SystemColors.ControlText
+                            StyleData.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.RightCenter
+                        End If
 
-                            Me.BeginUpdate()
-                            blnUpdating = True
+                        Me.BeginUpdate()
+                        Try
 
                             ' Set columns
                             Me.Rows.Count = 0
@@ -203,34 +199,24 @@ Partial Public Class AdomdDrillThroughTable
 
                             Me.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.SingleColumn
 
-                            blnUpdating = False
+                        Finally
                             Me.EndUpdate()
+                        End Try
 
 
-                            If Not myAdomdDataReader.IsClosed Then
-                                myAdomdDataReader.Close()
-                            End If
-
-                            myAdomdDataReader = Nothing
-
+                        If Not myAdomdDataReader.IsClosed Then
+                            myAdomdDataReader.Close()
                         End If
+
+                        myAdomdDataReader = Nothing
 
                     End If
 
-                End Using
+                End If
 
             End Using
 
-        Catch ex As System.Exception
-
-            If blnUpdating Then
-                blnUpdating = False
-                Me.EndUpdate()
-            End If
-
-            Throw
-
-        End Try
+        End Using
 
     End Sub
 

@@ -30,7 +30,6 @@ Partial Public Class AdomdPivotTable
             Dim c As Integer
             Dim myStyle As CellStyle
             Dim myStyleName As String
-            Dim myEmptyRange As CellRange
 
             myCellRange = MyBase.Selection
             myRows = 0
@@ -69,11 +68,10 @@ Partial Public Class AdomdPivotTable
                     Next
                 Next
             End If
-            ' A selection that mixes data-styled cells with other cells returns myEmptyRange
+            ' A selection that mixes data-styled cells with other cells returns an empty range
             ' instead of the base selection.
             If myCells > 0 AndAlso myRows > 0 Then
-                myEmptyRange = Me.GetCellRange(-1, -1)
-                Return myEmptyRange
+                Return Me.GetCellRange(-1, -1)
             End If
             Return myCellRange
         End Get

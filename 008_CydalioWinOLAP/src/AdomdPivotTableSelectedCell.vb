@@ -158,9 +158,6 @@ Public Class AdomdPivotTableSelectedCell
                 End Select
             End With
 
-        Catch ex As Exception
-            Dim MyException As Exception = ex
-            Throw
         Finally
             ' Still reached after an exception, before it passes to the caller.
             EndUpdate()

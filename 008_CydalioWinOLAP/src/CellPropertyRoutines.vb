@@ -453,7 +453,7 @@ Public Class CellPropertyRoutines
 
         End Select
 
-        PrepareMeasureDataType = CType(MyMeasure.DataType, System.Data.DbType)
+        PrepareMeasureDataType = MyMeasure.DataType
 
     End Function
 

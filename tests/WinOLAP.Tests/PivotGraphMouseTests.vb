@@ -91,19 +91,6 @@ Public Class PivotGraphMouseTests
             MouseUp.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.Right, 1, MyGraph.Width \ 2, MyY, 0)})
 
             Assert.Contains("Drill Through", MyMenu.Items.Cast(Of ToolStripItem)().Select(Function(I) I.Text))
-            MyMenu.Close()
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ARightClickOnAPointOffersItsMeasuresExceptions()
-        Using MyForm As New CurrentMemberGraphTests.HostForm() With {.Width = 600, .Height = 400}, MySample As New SamplePivotTable("SELECT {[Measures].[Quantity], [Measures].[Sales Amount]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]", MyForm)
-            Dim MyY As Integer
-            Dim MyGraph As Cydalio.Win.OLAP.PivotGraph = ShowGraph(MyForm, MySample.Table, MyY)
-            Dim MyMenu As ContextMenuStrip = CType(GetType(Cydalio.Win.OLAP.PivotGraph).GetField("PopupMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(MyGraph), ContextMenuStrip)
-
-            MouseUp.Invoke(MyGraph, {New MouseEventArgs(MouseButtons.Right, 1, MyGraph.Width \ 2, MyY, 0)})
-
             ' The exceptions of the point's measure go into the graph's menu, not the table's.
             Assert.Contains("Exceptions", MyMenu.Items.Cast(Of ToolStripItem)().Select(Function(I) I.Text))
             MyMenu.Close()
