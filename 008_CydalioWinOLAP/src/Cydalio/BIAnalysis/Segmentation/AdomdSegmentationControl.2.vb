@@ -136,7 +136,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
 
         Private Sub OnAdomdMDXResult_ExecuteStart(ByRef MyCPAsynQuery As IMDXResult)
 
-            IsBusy = False
+            IsBusy = True
 
             OnPropertyChanged(Me, SegmentationEvents.ExecuteStart)
 
