@@ -44,7 +44,7 @@ Partial Public Class AdomdSegmentationControl
 
                         Me.mvarSAData = DirectCast(ph.OLAPQuery, SAData).Clone(True)
 
-                        Me.RefreshQuery()
+                        Me.ExecuteHistory()
 
                     Else
                         Me.mvarHistoryOn = True
