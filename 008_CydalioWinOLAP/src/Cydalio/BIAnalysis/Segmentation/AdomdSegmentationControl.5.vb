@@ -57,7 +57,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
 
                 If Valid Then
                     For i = Ordinal + 1 To Me.SampleCase.LevelCount - 1
-                        Me.SampleCase.ExpandLevel(Me.SampleCase.GetLevel(Ordinal + 1))
+                        Me.SampleCase.ExpandLevel(Me.SampleCase.GetLevel(i))
                     Next
                 End If
 
