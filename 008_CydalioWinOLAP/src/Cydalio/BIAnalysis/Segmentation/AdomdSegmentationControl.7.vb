@@ -17,7 +17,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
         ''' <summary>
         ''' Rebuilds the selected node's children from axis 0 in result order. The first
         ''' mvarMaxNodes positions become nodes, and the next one becomes a "remaining" node. Errors
-        ''' are swallowed and the cursor is restored afterwards.
+        ''' are passed on to the caller once the cursor is restored.
         ''' </summary>
         Public Overrides Sub MaxNodesChanged()
             If mvarCellSet Is Nothing OrElse mvarCellSet.Axes Is Nothing OrElse mvarCellSet.Axes(0) Is Nothing OrElse mvarCellSet.Axes(0).Positions Is Nothing OrElse mvarCellSet.Axes(0).Positions.Count <= 0 Then Return
@@ -141,8 +141,10 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                 End Select
                 myLevel.SAMembers = myMySAMembers
             Catch ex As System.Exception
+                Throw
+            Finally
+                Cursor = Cursors.Default
             End Try
-            Cursor = Cursors.Default
         End Sub
 
         ''' <summary>
@@ -161,7 +163,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                 ' first member.
                 MySegmentation.Cells.Clear()
                 ' Change notification is off while cells are added and filters applied. It is
-                ' turned back on only after all of that completes.
+                ' turned back on after all of that completes or fails.
                 MySegmentation.NotifyPropertyChanged = False
                 Dim i As Integer = 0
                 For Each myPosition As Position In mvarCellSet.Axes(0).Positions
@@ -197,6 +199,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
 
                 MySegmentation.NotifyPropertyChanged = True
             Catch ex As System.Exception
+                MySegmentation.NotifyPropertyChanged = True
             End Try
             OnPropertyChanged(Me, SegmentationEvents.SegmentComputed, CObj(MySegmentation))
         End Sub
