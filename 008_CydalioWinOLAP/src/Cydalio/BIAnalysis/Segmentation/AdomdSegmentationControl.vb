@@ -32,12 +32,13 @@ Partial Public Class AdomdSegmentationControl
 
         OnPropertyChanged(Me, SegmentationEvents.ReportQueryCompleted, Nothing)
 
-        ' Any exception thrown below is caught and discarded, so the remaining events for this
-        ' query are not raised.
+        ' Any exception thrown below is caught and reported as a query error; the remaining
+        ' events for this query are not raised.
         Try
 
             If MyCellSet Is Nothing Then
                 OnPropertyChanged(Me, SegmentationEvents.ReportQueryError, IIf(MyLastError Is Nothing, Nothing, MyLastError))
+                Return
             End If
 
             ' An empty cell set ends the handler before ReportSelectedNodeCompleted is raised.
@@ -125,7 +126,8 @@ Partial Public Class AdomdSegmentationControl
 
                                     'check if the member is the top level of the panel
                                     'if it is then enable its filter
-                                    If Not String.IsNullOrEmpty(Me.Panel.TopLevel) AndAlso Me.Panel.TopLevel = _member.UniqueName Then
+                                    If (Not String.IsNullOrEmpty(_dimUniqueName) AndAlso _member.UniqueName <> _dimUniqueName) OrElse
+                                            (Not String.IsNullOrEmpty(Me.Panel.TopLevel) AndAlso Me.Panel.TopLevel = _member.UniqueName) Then
                                         _filter.Enabled = True
                                     Else
                                         _filter.Enabled = False
@@ -458,7 +460,7 @@ Partial Public Class AdomdSegmentationControl
 
 
         Catch ex As Exception
-
+            OnPropertyChanged(Me, SegmentationEvents.ReportQueryError, MyLastError)
         End Try
     End Sub
 
