@@ -57,6 +57,7 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
             If MyResult.SegmentationQuery IsNot Nothing Then
                 Return MyResult
             End If
+            MyResult.Dispose()
             Return Nothing
         End Function
 
