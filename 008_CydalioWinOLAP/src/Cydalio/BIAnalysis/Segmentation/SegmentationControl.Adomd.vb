@@ -311,11 +311,14 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
       End Try
 
       Try
-        ' Segmentation data is written before the document is saved. If it throws, this final Save
-        ' is skipped because both calls share one Try.
+        ' Segmentation data is written before the document is saved. The document is saved even
+        ' if writing the data throws, and that exception is passed on to the caller.
         SaveSegmentationData(MySegmentationQuery)
-        MySegmentationQuery.Document.Save()
-      Catch ex As Exception
+      Finally
+        Try
+          MySegmentationQuery.Document.Save()
+        Catch ex As Exception
+        End Try
       End Try
 
     End Sub
