@@ -83,13 +83,13 @@ Public Class FormSnapShotCell
                         Case .DT = DbType.Int32
                             .CV = CInt(Me.NBCurrentValue.Value)
                         Case .DT = DbType.Int64
-                            .CV = CInt(Me.NBCurrentValue.Value)
+                            .CV = CLng(Me.NBCurrentValue.Value)
                         Case .DT = DbType.UInt16
                             .CV = CUInt(Me.NBCurrentValue.Value)
                         Case .DT = DbType.UInt32
                             .CV = CUInt(Me.NBCurrentValue.Value)
                         Case .DT = DbType.UInt64
-                            .CV = CUInt(Me.NBCurrentValue.Value)
+                            .CV = CULng(Me.NBCurrentValue.Value)
                         Case .DT = DbType.Byte
                             .CV = CByte(Me.NBCurrentValue.Value)
                         Case .DT = DbType.SByte
