@@ -26,18 +26,18 @@ Partial Public Class AdomdPivotTable
             If Me.ParserQuery Is Nothing = False Then
                 Dim MyMdxParser As OlapParser.Parser = CType(Me.ParserQuery.ColumnsParser, OlapParser.Parser)
                 ' The column parser gates everything below. With no column parser, or no WITH
-                ' members on columns, the metadata is saved at once, whatever MySave says, and
+                ' members on columns, the metadata is saved at once when MySave is True, and
                 ' rows, pages, properties and styles are not written.
                 If MyMdxParser Is Nothing Then
-                    MyMdxQuery.Metadata.Save()
+                    If MySave = True Then MyMdxQuery.Metadata.Save()
                     Exit Sub
                 End If
                 If MyMdxParser.WithMembers Is Nothing Then
-                    MyMdxQuery.Metadata.Save()
+                    If MySave = True Then MyMdxQuery.Metadata.Save()
                     Exit Sub
                 End If
                 If MyMdxParser.WithMembers.Count <= 0 Then
-                    MyMdxQuery.Metadata.Save()
+                    If MySave = True Then MyMdxQuery.Metadata.Save()
                     Exit Sub
                 End If
                 Dim axisNode As XmlNode
@@ -91,21 +91,20 @@ Partial Public Class AdomdPivotTable
                 ' and styles are still written.
                 Try
                     Dim MyAdomdParser As OlapParser.Parser = CType(Me.ParserQuery.RowsParser, OlapParser.Parser)
-                    ' Exit Try saves at once and leaves only the rows block. Pages, properties
-                    ' and styles below are still written, and the final save still depends on
-                    ' MySave.
+                    ' Exit Try saves at once when MySave is True and leaves only the rows block.
+                    ' Pages, properties and styles below are still written.
                     If MyAdomdParser Is Nothing Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
                     ' With no WITH members on rows, the rows nodes are not cleared, so any
                     ' earlier row entries stay in the metadata.
                     If MyAdomdParser.WithMembers Is Nothing Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
                     If MyAdomdParser.WithMembers.Count <= 0 Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
 #Region "Rows Slicers"
@@ -154,15 +153,15 @@ Partial Public Class AdomdPivotTable
                     Dim MyAdomdParser As OlapParser.Parser = CType(Me.ParserQuery.PagesParser, OlapParser.Parser)
 
                     If MyAdomdParser Is Nothing Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
                     If MyAdomdParser.WithMembers Is Nothing Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
                     If MyAdomdParser.WithMembers.Count <= 0 Then
-                        MyMdxQuery.Metadata.Save()
+                        If MySave = True Then MyMdxQuery.Metadata.Save()
                         Exit Try
                     End If
 
@@ -251,8 +250,7 @@ Partial Public Class AdomdPivotTable
 
 #End Region
             End If
-            ' This save happens only when MySave is True. The early exits above may already
-            ' have saved the metadata regardless of MySave.
+            ' This save, like the early exits' saves above, happens only when MySave is True.
             If MySave = True Then MyMdxQuery.Metadata.Save()
         Catch ex As Exception
             Debug.WriteLine(ex.Message)
