@@ -137,7 +137,7 @@ Partial Public Class AdomdPivotTable
                 Next
 
 
-                If Me.FixedColPivotRanges.Exists(Me.FixedRowPivotRanges(intFirstRowKey).FirstRow.Col & "," & clmTemp(intFirstColUseableKey)) = False Then
+                If Me.FixedRowPivotRanges.Count = 0 OrElse Me.FixedColPivotRanges.Exists(Me.FixedRowPivotRanges(0).FirstRow.Col & "," & clmTemp(intFirstColUseableKey)) = False Then
                     Me.FixedColPivotRanges.Add(clmTemp(intFirstColUseableKey), MyMode)  'add to control data only
                 End If
             Next
