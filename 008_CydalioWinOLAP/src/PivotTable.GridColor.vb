@@ -275,7 +275,7 @@ Partial Public Class AdomdPivotTable
                                                 End If
                                             End If
                                         End If
-                                        SetCellStyle(nRow, nCol, oTotalsStyle)
+                                        SetCellStyle(nRow, oNewCol.Index, oTotalsStyle)
                                     Next
                                 End If
                             End If
@@ -327,7 +327,7 @@ Partial Public Class AdomdPivotTable
                                                 End If
                                             End If
                                         End If
-                                        SetCellStyle(nRow, nCol, oTotalsStyle)
+                                        SetCellStyle(nRow, oNewCol.Index, oTotalsStyle)
                                     Next
                                 End If
                             End If
