@@ -45,9 +45,11 @@ Partial Public Class AdomdPivotTable
 
             ' drillThrough is always False at this point.
             mvarPivotData = New PivotData(DirectCast(Cube, Connectors.Olap.Cube), PivotQueryString, drillThrough)
-            Return Res
 
         Catch ex As Exception
+
+            Res = False
+            Return Res
 
         End Try
 
