@@ -32,8 +32,8 @@ Public Class OlapDrillThrough
     End Property
 
     ''' <summary>
-    ''' Call this before the form is shown. Otherwise DrillThroughSource is Nothing, the query
-    ''' fails, and the empty Catch hides the error. The colour schema is read once here, so set
+    ''' Call this before the form is shown. Otherwise DrillThroughSource is Nothing and the query
+    ''' fails with an error message. The colour schema is read once here, so set
     ''' ColorSchema first.
     ''' </summary>
     Public Sub InitialiseControls()
@@ -54,8 +54,8 @@ Public Class OlapDrillThrough
     End Property
 
     Private Sub ExecuteQuery()
-        ' Every failure, including one raised inside the reader loop, is swallowed with no
-        ' message.
+        ' Every failure, including one raised inside the reader loop, is reported to the user in
+        ' a message.
         Try
             ' Any missing cube, connection or statement ends the query silently and leaves the
             ' grid as it was.
@@ -120,6 +120,7 @@ Public Class OlapDrillThrough
 
 
                                 .BeginUpdate()
+                                Try
 
                                 ' Counts are zeroed first so nothing from a previous run survives.
                                 ' The layout is then row 0 for headers, column 0 for row numbers,
@@ -170,7 +171,9 @@ Public Class OlapDrillThrough
 
                                 ' adjust column style and size
                                 .AllowSorting = AllowSortingEnum.SingleColumn
+                                Finally
                                 .EndUpdate()
+                                End Try
 
                                 If Not dr.IsClosed Then dr.Close()
                                 dr = Nothing
@@ -182,6 +185,7 @@ Public Class OlapDrillThrough
                 End Using
             End Using
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
