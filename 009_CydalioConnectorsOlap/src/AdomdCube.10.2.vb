@@ -26,13 +26,15 @@ Partial Public Class AdomdCube
         ' ADOMD filtering below run only when it comes back empty.
         MyMembers = GetMembers(MyStartLevel, MySearchConditions)
         MyError = Nothing
+        Dim MyReConnected As Boolean = False
         Try
             If MyMembers.Count > 0 Then
                 Return MyMembers
             Else
                 ' The connection is refreshed before querying the ADOMD level, and CloseConnection
-                ' below is reached only on paths that end without an earlier Return.
+                ' in the Finally block runs on every path once the reconnect has been made.
                 Me.Database.ReConnect(MyError, True)
+                MyReConnected = True
                 If MySearchConditions.Count = 1 Then
                     Dim MyCondition As SearchCondition
                     MyCondition = MySearchConditions.Item(0)
@@ -157,9 +159,10 @@ Partial Public Class AdomdCube
                         End Select
                     Next
                 End If
-                Me.Database.CloseConnection()
             End If
         Catch ex As Exception
+        Finally
+            If MyReConnected Then Me.Database.CloseConnection()
         End Try
         Return MyMembers
     End Function

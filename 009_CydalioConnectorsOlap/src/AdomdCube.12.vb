@@ -30,6 +30,7 @@ Partial Public Class AdomdCube
         Dim mSearchCondition As SearchCondition
 
         Dim mAdomdLevel As Microsoft.AnalysisServices.AdomdClient.Level = Nothing
+        Dim mReConnected As Boolean = False
 
         ' A missing or empty condition list returns an empty collection, never Nothing.
         If MySearchConditions Is Nothing Then
@@ -52,8 +53,7 @@ Partial Public Class AdomdCube
 
             If mDimMembers.Count > 0 Then
 
-                ' Exit Try here, and on every other early exit below, jumps past both
-                ' ReConnect and DisConnect.
+                ' Exit Try here jumps past ReConnect, so there is nothing to DisConnect.
                 Exit Try
 
             End If
@@ -61,6 +61,7 @@ Partial Public Class AdomdCube
             ' The error filled into mError is not inspected. A failed reconnect shows up only
             ' as an exception or an empty fetch later on.
             Me.Database.ReConnect(mError, True)
+            mReConnected = True
 
             If MySearchConditions.Count = 1 Then
 
@@ -346,12 +347,11 @@ Partial Public Class AdomdCube
 
             End If
 
-            ' Reached only when no branch returned early or raised. The atlevel and afterlevel
-            ' returns leave the connection as ReConnect left it.
-            Me.Database.DisConnect()
-
         Catch ex As Exception
 
+        Finally
+            ' Every path after the reconnect, early returns included, disconnects again.
+            If mReConnected Then Me.Database.DisConnect()
         End Try
 
         Return mDimMembers
