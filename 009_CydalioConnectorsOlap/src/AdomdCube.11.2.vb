@@ -60,7 +60,7 @@ Partial Public Class AdomdCube
 
                 AdomdMemberFilters = New MemberFilter(0) {}
 
-                AdomdMemberFilters(0) = New MemberFilter("UniqueName", "[")
+                AdomdMemberFilters(0) = New MemberFilter("UniqueName", "]")
 
                 AdomdMemberFilters(0).FilterType = MemberFilterType.EndsWith
 
@@ -107,7 +107,7 @@ Partial Public Class AdomdCube
 
                                 MyMemberPropertyName = ""
 
-                                MyMemberPropertyName &= MyParentMember.UniqueName & "."
+                                MyMemberPropertyName &= MyParentMember.Level.ChildLevel.UniqueName & "."
 
                                 MyMemberPropertyName &= "["
 
