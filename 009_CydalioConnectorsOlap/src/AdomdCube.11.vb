@@ -8,8 +8,8 @@ Partial Public Class AdomdCube
 
     ''' <summary>
     ''' Runs an MDX query over every member of MyLevel and maps each returned member to a
-    ''' Member. If anything inside the Try throws, the members collected up to that point are
-    ''' returned.
+    ''' Member. If anything inside the Try throws, an empty list is returned, so the caller reads
+    ''' the members another way.
     ''' </summary>
     Private Function GetAdomdMembersbyCellSet(ByVal MyLevel As Level, Optional ByVal MyIncludeProperties As Boolean = True) As Members
         Dim v_MdxQuery As String
@@ -99,7 +99,7 @@ Partial Public Class AdomdCube
                             End If
 
                             'Load Properties of Member
-                            If v_member.MemberProperties IsNot Nothing AndAlso v_member.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
+                            If MyIncludeProperties AndAlso v_member.MemberProperties IsNot Nothing AndAlso v_member.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
                                 For Each v_MemberProperty As Microsoft.AnalysisServices.AdomdClient.MemberProperty In v_member.MemberProperties
                                     ' Only properties named in the level's own property list
                                     ' are copied; any other property the server returns is
@@ -123,6 +123,7 @@ Partial Public Class AdomdCube
                 Next
             End If
         Catch ex As Exception
+            v_LocalMembers = New Members
         End Try
 
         Return v_LocalMembers
