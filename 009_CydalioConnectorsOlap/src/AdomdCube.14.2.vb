@@ -21,7 +21,7 @@ End Property
     ''' <summary>
     ''' Runs the MDX from MySearchConditions and turns every member on axis 0 into a Member of the
     ''' matching cube level. Returns an empty collection when there is no MDX, no start level, or
-    ''' the query fails.
+    ''' the query or the member mapping fails, so the caller can fall back on its filtered fetch.
     ''' </summary>
     Private Function GetAdomdMembersbyCellSet(ByVal MyStartLevel As Level, ByVal MySearchConditions As SearchConditions) As Members
         Dim MyMembers As New Members
@@ -86,7 +86,7 @@ End Property
                                         If MyAdomdMember.MemberProperties.Count > 0 Then
                                             ' Members of the measures level never get custom
                                             ' member properties.
-                                            If Not (MyInnerMember.UniqueName = "[Measures].[MeasuresLevel]") Then
+                                            If Not (String.Equals(MyAdomdMember.LevelName, "[MeasuresLevel]") OrElse String.Equals(MyAdomdMember.LevelName, "[Measures].[MeasuresLevel]")) Then
 
                                                 For Each MyAdomdMemberProperty In MyAdomdMember.MemberProperties
                                                     MyInnerMemberProperty = New MemberProperty(MyInnerMember)
@@ -116,11 +116,10 @@ End Property
             End If
 
         Catch ex As Exception
-
+            MyMembers = New Members
         End Try
 
-        ' Any exception is swallowed. Members added before the failure are still returned, so the
-        ' result may be partial.
+        ' Any exception drops the members added before it, so a partial result is never returned.
         Return MyMembers
 
     End Function
@@ -180,7 +179,7 @@ End Property
 
                                     If Not (MyAdomdMember.MemberProperties Is Nothing) Then
                                         If MyAdomdMember.MemberProperties.Count > 0 Then
-                                            If Not (aCategory.UniqueName = "[Measures].[MeasuresLevel]") Then
+                                            If Not (String.Equals(MyAdomdMember.LevelName, "[MeasuresLevel]") OrElse String.Equals(MyAdomdMember.LevelName, "[Measures].[MeasuresLevel]")) Then
 
                                                 For Each MyAdomdMemberProperty In MyAdomdMember.MemberProperties
                                                     aCategoryProperty = New MemberProperty(aCategory)
@@ -208,7 +207,7 @@ End Property
             End If
 
         Catch ex As Exception
-
+            myMembers = New Members
         End Try
 
         Return myMembers
