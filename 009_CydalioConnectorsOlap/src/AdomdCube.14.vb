@@ -133,9 +133,10 @@ Partial Public Class AdomdCube
                 Next
             End If
         Catch expCellSet As Exception
+            Throw
         End Try
-        ' Any error during the query or the loop is swallowed, so the caller may get an empty or
-        ' partial collection.
+        ' Any error during the query or the loop reaches the caller, so no partial collection is
+        ' returned.
         GetAdomdMembersbyCellSet = _Members
     End Function
     ''' <summary>
@@ -187,8 +188,10 @@ Partial Public Class AdomdCube
                     Next
                 End If
             Catch expCellSet As Exception
+                _Members = New Members
             End Try
-            ' Errors are swallowed here too, returning whatever was collected before the failure.
+            ' An error here drops the members collected before it, so the caller gets an empty
+            ' collection, as for a query that finds nothing, instead of a partial one.
             GetMembersbyMdx = _Members
         End If
 
