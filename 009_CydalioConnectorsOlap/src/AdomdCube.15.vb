@@ -144,9 +144,8 @@ Partial Public Class AdomdCube
 
                         Case SearchConditionTypeEnum.Wildcard
 
-                            ' An empty result so far is replaced, not intersected, so a later
-                            ' condition can bring back members that an earlier condition returned
-                            ' none of.
+                            ' The first condition's result is taken as is; later ones are
+                            ' intersected with it, and an empty result ends the loop.
                             If MyMembers.Total = 0 Then
                                 MyMembers = Me.GetMembersByFilter(MyStartMember, MyAdomdParent, MySearchCondition.PropertyName _
                                                                 , MySearchCondition.PropertyValue _
@@ -223,19 +222,21 @@ Partial Public Class AdomdCube
 
                     End Select
 
+                    If MyMembers.Total = 0 Then Exit For
+
                 Next
 
             End If
 
-            ' Only the path that falls through reaches this call; the Return statements inside the
-            ' Try leave before it.
-            Me.Database.ReleaseConnections()
-
         Catch ex As Exception
+            MyMembers = New Members
+        Finally
+            ' Every path out of the Try, including its Return statements, reaches this call.
+            Me.Database.ReleaseConnections()
         End Try
 
-        ' Any exception is swallowed, so the caller gets whatever MyMembers held when it was
-        ' raised, possibly only partly intersected.
+        ' Any exception drops the members gathered so far, so the caller gets an empty list, as
+        ' for a search that matches nothing, never a partly intersected one.
         Return MyMembers
 
     End Function
@@ -381,6 +382,7 @@ Partial Public Class AdomdCube
 
             Next
         Catch ex As Exception
+            MyMembers = New Members
         End Try
 
         Return MyMembers
