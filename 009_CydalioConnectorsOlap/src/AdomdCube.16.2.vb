@@ -65,7 +65,7 @@ Partial Public Class AdomdCube
                                     If Not IsDBNull(row("COORDINATE_TYPE")) Then
                                         ' A column value that is not numeric makes this
                                         ' conversion throw. That aborts the rest of the pass,
-                                        ' but actions already added stay in MyActions.
+                                        ' and actions already added are discarded.
                                         MyAction.CoordinateType = CType(CStr(row("COORDINATE_TYPE")), ActionCoordinateTypeEnum)
                                     End If
                                     If Not IsDBNull(row("ACTION_TYPE")) Then
@@ -85,12 +85,13 @@ Partial Public Class AdomdCube
                 Next MyCoordinateType
             End If
             ' The first pass returns only when it found at least one action. An exception or
-            ' an empty result leads on to the second pass, which appends to the same
+            ' an empty result leads on to the second pass, which starts from an empty
             ' collection.
             If MyActions.Count > 0 Then
                 Return MyActions
             End If
         Catch ex As Exception
+            MyActions = New Actions(Me)
         End Try
         ' This pass repeats the same query with named restrictions and the MDSCHEMA_ACTIONS
         ' schema name. Any exception is swallowed here too.
