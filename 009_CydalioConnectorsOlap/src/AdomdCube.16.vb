@@ -67,10 +67,9 @@ Partial Public Class AdomdCube
 								MyMember.ExtendedProperties.Add("IsDefault", GetType(Boolean), True)
 							End If
 
-							' The member named "[Measures].[MeasuresLevel]" keeps no custom
-							' properties. Every other member copies all properties the server
-							' returned.
-							If Not MyAdomdMember.Properties Is Nothing AndAlso MyAdomdMember.Properties.Count > 0 AndAlso MyMember.UniqueName <> "[Measures].[MeasuresLevel]" Then
+							' A member of the measures level keeps no custom properties. Every
+							' other member copies all properties the server returned.
+							If Not MyAdomdMember.Properties Is Nothing AndAlso MyAdomdMember.Properties.Count > 0 AndAlso Not (String.Equals(MyAdomdMember.LevelName, "[MeasuresLevel]") OrElse String.Equals(MyAdomdMember.LevelName, "[Measures].[MeasuresLevel]")) Then
 
 								For Each MyAdomdMemberProperty In MyAdomdMember.Properties
 
@@ -88,8 +87,7 @@ Partial Public Class AdomdCube
 
 							End If
 
-							' Any exception ends the loop silently, and the members added so
-							' far are still returned.
+							' Any exception ends the loop and drops the members added so far.
 							MyMembers.Add(MyMember, False)
 
 						Next
@@ -101,6 +99,7 @@ Partial Public Class AdomdCube
 			End If
 
 		Catch ex As Exception
+			MyMembers = New Members()
 		End Try
 
 		Return MyMembers
@@ -153,7 +152,7 @@ Partial Public Class AdomdCube
 								MyMember.ExtendedProperties.Add("IsDefault", GetType(Boolean), True)
 							End If
 
-							If Not MyAdomdMember.Properties Is Nothing AndAlso MyAdomdMember.Properties.Count > 0 AndAlso MyMember.UniqueName <> "[Measures].[MeasuresLevel]" Then
+							If Not MyAdomdMember.Properties Is Nothing AndAlso MyAdomdMember.Properties.Count > 0 AndAlso Not (String.Equals(MyAdomdMember.LevelName, "[MeasuresLevel]") OrElse String.Equals(MyAdomdMember.LevelName, "[Measures].[MeasuresLevel]")) Then
 
 								For Each MyAdomdMemberProperty In MyAdomdMember.Properties
 
@@ -180,6 +179,7 @@ Partial Public Class AdomdCube
 			End If
 
 		Catch ex As Exception
+			MyMembers = New Members()
 		End Try
 
 		Return MyMembers
