@@ -81,8 +81,9 @@ Partial Public Class AdomdCube
                 Next
             End If
         Catch ex As Exception
+            Throw
         End Try
-        ' After an exception, the actions added before it are still returned.
+        ' An exception is passed on to the caller rather than returning a partial list.
         Return Actions
     End Function
 #End Region

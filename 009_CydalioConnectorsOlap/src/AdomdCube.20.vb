@@ -124,10 +124,10 @@ Partial Public Class AdomdCube
                 Next
             End If
         Catch ex As Exception
-
+            Throw
         Finally
 
-            ' Runs on every exit, so actions collected before an exception are still returned.
+            ' Runs on every exit; an exception still reaches the caller rather than a partial list.
             GetAllActions2005 = c
 
         End Try
