@@ -98,10 +98,10 @@ Partial Public Class AdomdCube
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
-        ' A failure part-way through returns whatever entries were gathered before it.
+        ' A failure part-way through is passed on to the caller.
         Return OurOutput
 
     End Function
@@ -312,7 +312,7 @@ Partial Public Class AdomdCube
             Return MyLevel
 
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return Nothing
