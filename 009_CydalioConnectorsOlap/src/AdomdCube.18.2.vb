@@ -152,7 +152,7 @@ Public Class AdomdCube
             MyRestrictionsArray2(3) = Nothing
             MyRestrictionsArray2(4) = Nothing
             MyRestrictionsArray2(5) = MyCoordinate
-            MyRestrictionsArray2(6) = "4"
+            MyRestrictionsArray2(6) = CStr(CInt(MyCoordinateType))
 
             If Me.Database.ActiveConnection Is Nothing Then
                 Return myActions
