@@ -9,9 +9,8 @@ Partial Public Class AdomdCube
 	Inherits Cube
 
        ''' <summary>
-       ''' Lists every dimension of this cube. Any exception ends the listing, and the dimensions
-       ''' read before it are still returned, so callers cannot tell a failure from a cube with
-       ''' fewer dimensions.
+       ''' Lists every dimension of this cube. Any exception ends the listing and is passed on to
+       ''' the caller.
        ''' </summary>
        Private Function GetDimensions() As Dimensions
 
@@ -104,6 +103,7 @@ Partial Public Class AdomdCube
                End If
 
            Catch ex As Exception
+               Throw
            End Try
 
            Return myDimensions
@@ -112,7 +112,7 @@ Partial Public Class AdomdCube
 
        ''' <summary>
        ''' Lists the members of MyLevel. It needs MyLevel.Dimension and MyLevel.Hierarchy to be
-       ''' set; otherwise the exception is swallowed and the list comes back empty.
+       ''' set; otherwise an exception is passed on to the caller.
        ''' </summary>
        Private Function GetMembers(ByVal MyLevel As Level) As Members
 
@@ -176,6 +176,7 @@ Partial Public Class AdomdCube
                End Using
 
            Catch ex As Exception
+               Throw
            End Try
 
            Return myMembers
@@ -184,7 +185,7 @@ Partial Public Class AdomdCube
 
        ''' <summary>
        ''' Lists the direct children of MyParent, restricted to its cube, dimension and hierarchy.
-       ''' Errors leave the list empty or partly filled.
+       ''' Errors are passed on to the caller.
        ''' </summary>
        Private Function GetChildren(ByVal MyParent As Member) As Members
 
@@ -254,6 +255,7 @@ Partial Public Class AdomdCube
                End Using
 
            Catch ex As Exception
+               Throw
            End Try
 
            Return myMembers
@@ -288,9 +290,9 @@ Partial Public Class AdomdCube
                            If myTable.Rows Is Nothing = False Then
                                If myTable.Rows.Count > 0 Then
 
-                                   Dim myMemberProperty As New MemberProperty(MyMember)
-
                                    For Each row As DataRow In myTable.Rows
+
+                                       Dim myMemberProperty As New MemberProperty(MyMember)
 
                                        If Not IsDBNull(row("PROPERTY_NAME")) Then
                                            myMemberProperty.Name = CStr(row("PROPERTY_NAME"))

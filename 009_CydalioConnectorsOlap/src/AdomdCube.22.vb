@@ -9,8 +9,8 @@ Partial Public Class AdomdCube
 #Region "Public Methods and Functions"
 
     ''' <summary>
-    ''' Lists the cube's dimensions from MDSCHEMA_DIMENSIONS. Any exception is swallowed, so callers
-    ''' get only the dimensions read before it, and cannot tell a failure from an empty cube.
+    ''' Lists the cube's dimensions from MDSCHEMA_DIMENSIONS. Any exception ends the listing and is
+    ''' passed on to the caller.
     ''' </summary>
     Private Function GetDimensions() As Cydalio.Connectors.Olap.Dimensions
         Dim dms As Dimensions
@@ -91,10 +91,11 @@ LoopIt:
 
                 End While
             Finally
-                ' This runs even on an exception, before the outer Catch swallows it.
+                ' This runs even on an exception, before the outer Catch passes it on.
                 If TypeOf r Is IDisposable Then DirectCast(r, IDisposable).Dispose()
             End Try
         Catch ex As Exception
+            Throw
         End Try
         Return dms
     End Function
@@ -102,7 +103,7 @@ LoopIt:
 
     ''' <summary>
     ''' Lists the members of one level of this cube. It returns an empty collection when the
-    ''' connection cannot be opened, and a partial one if an exception is raised.
+    ''' connection cannot be opened, and passes any exception on to the caller.
     ''' </summary>
     Private Function GetMembers(ByVal MyLevel As Cydalio.Connectors.Olap.Level) As Cydalio.Connectors.Olap.Members
 
@@ -191,13 +192,14 @@ LoopIt:
                 If ADODBcn Is Nothing = False Then ADODBcn.Dispose()
             End Try
         Catch ex As Exception
+            Throw
         End Try
         Return mems
     End Function
 
     ''' <summary>
-    ''' Lists the direct children of one member, with the same empty or partial results on failure
-    ''' as GetMembers.
+    ''' Lists the direct children of one member; like GetMembers, it passes any exception on to
+    ''' the caller.
     ''' </summary>
     Private Function GetChildren(ByVal MyParent As Cydalio.Connectors.Olap.Member) As Cydalio.Connectors.Olap.Members
         Dim chldres As Members
@@ -290,6 +292,7 @@ LoopIt:
                 End If
             End Try
         Catch ex As Exception
+            Throw
         End Try
         Return chldres
     End Function
