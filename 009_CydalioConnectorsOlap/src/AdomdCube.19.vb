@@ -114,9 +114,10 @@ Partial Public Class AdomdCube
 			End If
 
 		Catch ex As Exception
+			RetVal2 = New Actions(Me)
 		End Try
 		' This runs only when the first pass found nothing or threw. Rows the first pass added
-		' before throwing stay in RetVal2, and this pass adds to them.
+		' before throwing are discarded, so this pass starts from an empty list.
 		Try
 
 			Dim MyCoord As Array
