@@ -104,7 +104,7 @@ Partial Public Class AdomdCube
     ''' </summary>
     Public Overrides ReadOnly Property ServerNamedSetGroups(Optional ByVal MyRefresh As Boolean = False) As NamedSetGroups
         Get
-            If mvarServerNamedSetGroups Is Nothing Then
+            If mvarServerNamedSetGroups Is Nothing OrElse MyRefresh Then
                 mvarServerNamedSetGroups = New NamedSetGroups(Me)
             End If
 
@@ -208,13 +208,14 @@ Partial Public Class AdomdCube
                             Next
 
                             mvarServerNamedSetGroups.Add(mvarNamedSetGroup)
-                            ' Disconnect is reached only when named sets were loaded.
-                            Me.Database.Disconnect()
                         End If
                     End If
                 End If
             Catch ex As Exception
 
+            Finally
+                ' Disconnect after the reconnect, whether or not named sets were loaded.
+                Me.Database.Disconnect()
             End Try
 
             ' An exception before the group is added leaves the collection empty, so the next
