@@ -19,7 +19,6 @@ Public Class AdomdCube
 			If CType(cn, System.Data.IDbConnection).State = System.Data.ConnectionState.Closed Then
 				cn.Open()
 			End If
-			CType(cn, System.Data.IDbConnection).Open()
 
 			' Both restrictions narrow the rowset to this cube and the given dimension.
 			rs.Add("CUBE_NAME", Me.UniqueName)
@@ -115,7 +114,6 @@ Public Class AdomdCube
 				If CType(cn, System.Data.IDbConnection).State = System.Data.ConnectionState.Closed Then cn.Open()
 				' If the connection cannot be opened, the measure group is left unchanged.
 				If CType(cn, System.Data.IDbConnection).State <> System.Data.ConnectionState.Open Then Exit Sub
-				CType(cn, System.Data.IDbConnection).Open()
 
 				Dim dt As DataTable
 				Dim rs As AdomdRestrictionCollection = New AdomdRestrictionCollection()
