@@ -46,10 +46,10 @@ Partial Public Class AdomdCube
             Dim nv As Actions
             If (Me.Parent.OlapServerNM = OlapServerType.AnalysisServices) Then
                 nv = Me.GetActions(MyCoordinate)
-                Return nv
             Else
-                Return Me.GetSchemaActions(MyCoordinate)
+                nv = Me.GetSchemaActions(MyCoordinate)
             End If
+            If nv IsNot Nothing AndAlso nv.Count > 0 Then Return nv
         Catch Ex As Exception
 
 
@@ -167,17 +167,30 @@ Partial Public Class AdomdCube
 
         End Try
 
-        ' The third attempt has no invocation restriction and a different fixed coordinate type.
+        ' The third attempt restricts by the caller's coordinate type and invocation type.
         ' It is the only attempt that copies rows into Actions.
         Try
-            ReDim Restrictions(6)
+            ReDim Restrictions(7)
             Restrictions(0) = Me.ParentDatabase.Name
             Restrictions(1) = Nothing
             Restrictions(2) = Me.Name
             Restrictions(3) = Nothing
             Restrictions(4) = Nothing
             Restrictions(5) = MyCoordinate
-            Restrictions(6) = (4).ToString()
+            Restrictions(6) = CStr(MyCoordinateType)
+            Restrictions(7) = Nothing
+            If Me.Parent.OlapServerNM = OlapServerType.AnalysisServices Then
+                Select Case MyInvocationType
+                    Case ActionInvocationTypeEnum.BatchAction
+                        Restrictions(7) = CStr(1)
+                    Case ActionInvocationTypeEnum.InteractiveAction
+                        Restrictions(7) = CStr(2)
+                    Case ActionInvocationTypeEnum.NonInteractiveAction
+                        Restrictions(7) = CStr(4)
+                End Select
+            ElseIf MyInvocationType <> ActionInvocationTypeEnum.Any Then
+                Restrictions(7) = CStr(MyInvocationType)
+            End If
             MemberRestrictions = Restrictions
 
             If Me.ParentDatabase.CurrentConnection Is Nothing Then Return Actns
