@@ -38,8 +38,8 @@ Partial Public Class AdomdCube
           If t.Rows Is Nothing Then Exit Sub
           If t.Rows.Count <= 0 Then Exit Sub
 
-          Dim MyProperty As MemberProperty = New MemberProperty(MyMember)
           For Each MyRow As DataRow In t.Rows
+            Dim MyProperty As MemberProperty = New MemberProperty(MyMember)
 
             ' Fields are only overwritten when the column holds a non-empty value.
             If Not StrDsNtg(MyRow("PROPERTY_NAME")) = String.Empty Then
