@@ -5,12 +5,12 @@ Partial Public Class AdomdCube : Inherits Cube
 #Region " Server Named Set Collection "
     Private mvarServerNamedSetGroups As NamedSetGroups
     ''' <summary>
-    ''' Loads the server's named sets once and caches them. While the collection stays empty, every
+    ''' Loads the server's named sets and caches them until a refresh is requested. While the collection stays empty, every
     ''' read tries the load again.
     ''' </summary>
     Public Overrides ReadOnly Property ServerNamedSetGroups(Optional ByVal MyRefresh As Boolean = False) As NamedSetGroups
         Get
-            If mvarServerNamedSetGroups Is Nothing Then
+            If mvarServerNamedSetGroups Is Nothing OrElse MyRefresh Then
                 mvarServerNamedSetGroups = New NamedSetGroups(Me)
             End If
             ' A filled collection comes back without touching the connection.
