@@ -59,7 +59,7 @@ Partial Public Class AdomdCube
                     Select Case propertyName
 
                         Case DimensionPropertyEnum.DIMENSION_CAPTION.ToString()
-                            dimensionPrj.Properties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString(), adomdProperty.GetType(), adomdProperty.Value)
+                            dimensionPrj.Properties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString(), adomdProperty.Type, adomdProperty.Value)
 
                         Case DimensionPropertyEnum.DIMENSION_TYPE.ToString()
                             ' A null value is skipped, so the field keeps its default instead
