@@ -28,6 +28,7 @@ Partial Public Class AdomdCube
             MyMeasureGroup.UniqueName = MyLevel.UniqueName & ".[" & MyMeasureGroup.Name & "]"
 
             Dim AdomdMeasure As Microsoft.AnalysisServices.AdomdClient.Measure
+            Dim AddedFolders As New HashSet(Of String)
             For Each AdomdMeasure In AdomdCube.Measures
                 Dim MyMeasure As New Measure(MyMeasureGroup, MeasureScopeEnum.CubeScope)
                 MyMeasure.Name = AdomdMeasure.Name
@@ -92,15 +93,18 @@ Partial Public Class AdomdCube
                     End If
                 End If
                 If MyMeasure.GroupName.Equals(String.Empty) = False Then
-                    Dim FoundMeasureGroup As New MeasureGroup(MyLevel, MeasureGroupEnum.Default)
-                    FoundMeasureGroup.Name = MyMeasure.GroupName
-                    FoundMeasureGroup.UniqueName = Me.UniqueName & ".[" & FoundMeasureGroup.Name & "]"
-                    MyLevel.Measures.Add(FoundMeasureGroup)
+                    Dim FoundMeasureGroup As MeasureGroup = CType(MyLevel.Measures.Item(MyMeasure.GroupName), MeasureGroup)
+                    If FoundMeasureGroup Is Nothing Then
+                        FoundMeasureGroup = New MeasureGroup(MyLevel, MeasureGroupEnum.Default)
+                        FoundMeasureGroup.Name = MyMeasure.GroupName
+                        FoundMeasureGroup.UniqueName = Me.UniqueName & ".[" & FoundMeasureGroup.Name & "]"
+                        MyLevel.Measures.Add(FoundMeasureGroup)
+                    End If
                     'See if you can find a measure group with the name
                     If MyLevel.Measures.Item(MyMeasure.GroupName) IsNot Nothing Then
                         CType(MyLevel.Measures.Item(MyMeasure.GroupName), MeasureGroup).AddMeasureToMeasureGroup(MyMeasure)
                     End If
-                    If Not String.Equals(MyMeasure.DisplayFolder, String.Empty) Then
+                    If Not String.Equals(MyMeasure.DisplayFolder, String.Empty) AndAlso AddedFolders.Add(FoundMeasureGroup.UniqueName & ".[" & MyMeasure.DisplayFolder & "]") Then
                         Dim FoundMeasureDisplayFolder As New MeasureDisplayFolder(FoundMeasureGroup)
                         FoundMeasureDisplayFolder.Name = MyMeasure.DisplayFolder
                         FoundMeasureDisplayFolder.UniqueName = FoundMeasureGroup.UniqueName & ".[" & FoundMeasureDisplayFolder.Name & "]"
@@ -153,11 +157,8 @@ Partial Public Class AdomdCube
 
         MySQL = String.Empty
         UniqueName = MyPivotMember.UniqueName
-        ' Undoubling first and then doubling every quote keeps a name that already has doubled
-        ' quotes from being doubled twice, so "O''Neil" and "O'Neil" both become "O''Neil" in the
-        ' query.
-        UniqueName = Replace(UniqueName, "''", "'")
-        UniqueName = Replace(UniqueName, "'", "''")
+        ' The unique name is used in bracket syntax, so its quotes are passed to the query as they
+        ' are.
         ' Removing ".CHILDREN" makes the set name the member itself, so the query returns that
         ' member's properties rather than its children's.
         UniqueName = Replace(UniqueName, ".CHILDREN", "")
@@ -182,6 +183,7 @@ Partial Public Class AdomdCube
         ' it starts closed.
         MyConnection = New AdomdDB.AdomdConnection(CType(Me.Database.Connection, AdomdDB.AdomdConnection))
 
+        Try
         If MyConnection.State = ConnectionState.Closed Then MyConnection.Open()
 
         If MyConnection.State = ConnectionState.Open Then
@@ -211,6 +213,9 @@ Partial Public Class AdomdCube
             Catch ex As Exception
             End Try
         End If
+        Finally
+            MyConnection.Dispose()
+        End Try
     End Sub
 
     Public Overrides ReadOnly Property Perspectives As Cubes

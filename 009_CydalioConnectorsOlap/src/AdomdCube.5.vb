@@ -229,11 +229,8 @@ Partial Public Class AdomdCube
 
         MemberUniqueName = CStr(MyPivotMember.UniqueName)
 
-        ' Undo any doubling first, then double every quote, so a name that arrives already escaped
-        ' is not escaped twice: O''Neil becomes O'Neil and then O''Neil, the same result as from
-        ' O'Neil.
-        MemberUniqueName = Replace(MemberUniqueName, "''", "'")
-        MemberUniqueName = Replace(MemberUniqueName, "'", "''")
+        ' The unique name is used in bracket syntax, so its quotes are passed to the query as they
+        ' are.
         ' This Replace is case-sensitive, so only the upper-case suffix is stripped; a name like
         ' X.CHILDREN becomes the single member X.
         MemberUniqueName = Replace(MemberUniqueName, ".CHILDREN", "")
@@ -308,6 +305,8 @@ Partial Public Class AdomdCube
 
         Catch ex As Exception
             'AdomdClient Bug
+        Finally
+            MyAdomdConnection.Dispose()
         End Try
 
     End Sub
