@@ -32,7 +32,7 @@ Partial Public Class AdomdCube
 					' Names are matched case-sensitively against the enum member names, so
 					' each member must be spelled exactly like the server's property name.
 					Case DimensionPropertyEnum.DIMENSION_CAPTION.ToString
-						MyDimension.ExtendedProperties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, prop.GetType, CleanValue(prop.Value))
+						MyDimension.ExtendedProperties.Add(DimensionPropertyEnum.DIMENSION_CAPTION.ToString, prop.Type, CleanValue(prop.Value))
 					Case DimensionPropertyEnum.DIMENSION_TYPE.ToString
 						If Not myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value Is Nothing Then
 							MyDimension.DimensionType = CType(CleanInteger(myAdomdObject.Properties(DimensionPropertyEnum.DIMENSION_TYPE.ToString).Value), DimensionTypeEnum)
