@@ -150,7 +150,7 @@ Partial Public Class AdomdCube
                     strArrParentMembers(intMemberLoop) &= MyLevel.UniqueName & ".[" & MyLevel.LevelProperties(intMemberLoop).Name & "]"
                 Next
                 ReDim MyFilter(0)
-                MyFilter(0) = New MemberFilter("UniqueName", "[")
+                MyFilter(0) = New MemberFilter("UniqueName", "]")
                 MyFilter(0).FilterType = MemberFilterType.EndsWith
 
                 ' Requests members from index 0, at most MyLevel.MemberCount of them.
