@@ -84,7 +84,8 @@ Partial Public Class AdomdCube
         LevelMembers = New Members()
         AppError = Nothing
 
-        ' Any exception while loading ends the loop, and the members added so far are returned.
+        ' Any exception while loading returns an empty list, so the caller reads the members
+        ' another way instead of taking a partial list.
         Try
             Dim CellSet As Microsoft.AnalysisServices.AdomdClient.CellSet = GetCellSet(CellSetQuery, AppError)
 
@@ -110,7 +111,7 @@ Partial Public Class AdomdCube
                                 tmpMember.MemberProperties.Add("IsDefault", GetType(Boolean), True)
                             End If
 
-                            If bfgMember.MemberProperties IsNot Nothing AndAlso bfgMember.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
+                            If MyIncludeProperties AndAlso bfgMember.MemberProperties IsNot Nothing AndAlso bfgMember.MemberProperties.Count > 0 AndAlso MyLevel.UniqueName <> "[Measures].[MeasuresLevel]" Then
 
                                 For Each bfgMemberProperty In bfgMember.MemberProperties
 
@@ -143,7 +144,7 @@ Partial Public Class AdomdCube
             End If
 
         Catch ex As Exception
-
+            LevelMembers = New Members()
         End Try
 
         Return LevelMembers
