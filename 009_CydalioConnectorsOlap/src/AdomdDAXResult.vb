@@ -280,9 +280,9 @@ Public Class AdomdDAXResult
                 '** all we gotta do is initiate it
                 If Me.BackgroundWorker.WorkerSupportsCancellation Then
                     ' CancelAsync does not stop a run that is still in progress, so
-                    ' RunWorkerAsync then throws while the worker is busy. The empty Catch
-                    ' swallows that, so a second call during a background run starts nothing
-                    ' and raises no error event, although ExecuteStart has already fired.
+                    ' RunWorkerAsync then throws while the worker is busy. The Catch below
+                    ' reports that through ExecuteError, so a second call during a background
+                    ' run starts nothing, although ExecuteStart has already fired.
                     Me.BackgroundWorker.CancelAsync()
                 End If
                 Me.BackgroundWorker.RunWorkerAsync()
@@ -294,7 +294,12 @@ Public Class AdomdDAXResult
                 End If
             End If
         Catch ex As Exception
-
+            mvarLastError = New ApplicationError(
+            ErrorTypeEnum.OperationError, _
+            ErrorSeverityEnum.Severe, _
+            ex, _
+            Me.GetType.Name)
+            RaiseEvent ExecuteError(Me)
         End Try
     End Sub
 
@@ -392,6 +397,7 @@ Public Class AdomdDAXResult
                 mvarConnection.Open()
             End If
             If mvarConnection.State = ConnectionState.Open Then
+                If Not mvarCommand Is Nothing Then mvarCommand.Dispose()
                 mvarCommand = New AdomdCommand(Me.MdxCommand, mvarConnection)
                 mvarCommand.CommandType = CommandType.Text
                 '** Timeout of 0 means indefinite
@@ -408,7 +414,7 @@ Public Class AdomdDAXResult
                 If Me.Cube.Database.IsConnected Then
                     mvarAdomdReader = mvarCommand.ExecuteReader()
                 Else
-                    mvarConnection.Open()
+                    If mvarConnection.State <> ConnectionState.Open Then mvarConnection.Open()
                     mvarAdomdReader = mvarCommand.ExecuteReader
                 End If
             End If
@@ -554,10 +560,12 @@ Public Class AdomdDAXResult
     ''' </summary>
     Private Function GetAdomdDataReader(ByVal e As System.ComponentModel.DoWorkEventArgs) As AdomdDataReader
         Dim reader As AdomdDataReader
+        Dim cmd As AdomdCommand
         Dim acp As AdomdParameter
         Dim p As Parameter
-        ' The pending-cancel check happens only before the command is built. Once
-        ' ExecuteReader is running, only CancelQuery cancelling mvarCommand can stop it.
+        ' The pending-cancel check happens before the command is built and again before it
+        ' is executed. Once ExecuteReader is running, only CancelQuery cancelling mvarCommand
+        ' can stop it.
         If Me.BackgroundWorker.CancellationPending Then
             If Not mvarCommand Is Nothing Then
                 mvarCommand.Cancel()
@@ -574,6 +582,7 @@ Public Class AdomdDAXResult
             Exit Function
         End If
         reader = Nothing
+        If Not mvarCommand Is Nothing Then mvarCommand.Dispose()
         mvarCommand = Nothing
         mvarLastError = Nothing
         mvarStartTime = Now.Ticks
@@ -590,18 +599,21 @@ Public Class AdomdDAXResult
                 mvarConnection.Open()
             End If
             If mvarConnection.State = ConnectionState.Open Then
-                mvarCommand = New AdomdCommand(Me.MdxCommand, mvarConnection)
-                mvarCommand.CommandType = CommandType.Text
+                cmd = New AdomdCommand(Me.MdxCommand, mvarConnection)
+                cmd.CommandType = CommandType.Text
                 '** Timeout of 0 means infinte
-                mvarCommand.CommandTimeout = 0
+                cmd.CommandTimeout = 0
                 If Not Me.Parameters Is Nothing AndAlso Me.Parameters.Count > 0 Then
                     For Each p In Me.Parameters
-                        acp = mvarCommand.Parameters.Add(New AdomdParameter)
+                        acp = cmd.Parameters.Add(New AdomdParameter)
                         acp.ParameterName = p.Name
                         acp.Value = p.Value
                     Next
                 End If
-                reader = mvarCommand.ExecuteReader()
+                mvarCommand = cmd
+                If Not Me.BackgroundWorker.CancellationPending Then
+                    reader = cmd.ExecuteReader()
+                End If
             End If
         Catch aex As AdomdErrorResponseException
             Select Case aex.ErrorCode
@@ -652,6 +664,9 @@ Public Class AdomdDAXResult
                               Me.GetType.Name)
             reader = Nothing
         End Try
+        If Me.BackgroundWorker.CancellationPending Then
+            e.Cancel = True
+        End If
 
         ' Timing is recorded even when the query failed, so ExecutionTime covers the failed
         ' attempt as well.
