@@ -118,6 +118,7 @@ Public Class AdomdDatabase
                                 Dim MyCubeNew As Cydalio.Connectors.Olap.AdomdCube
                                 MyCubeNew = New Cydalio.Connectors.Olap.AdomdCube(Me, MyDatabase.Name)
                                 Me.SetAdomdDefinition(MyDatabase, MyCubeNew)
+                                If Me.mvarCubes Is Nothing Then Me.mvarCubes = New Cubes(Me)
                                 Me.mvarCubes.Add(MyCubeNew)
                             End If
                         Next
@@ -139,17 +140,21 @@ Public Class AdomdDatabase
         End Try
         ' Also exits when the connection was not Closed and nothing was attempted.
         If MyHasError = False Then Exit Sub
+        Dim MyNewConnection As AdomdConnection = Nothing
         Try
             ' This fallback is reached only when the first attempt threw. It builds a second
             ' connection from the current one. The field is replaced only once that connection
             ' reports Open, so a failed open keeps the old connection. Errors here are
             ' swallowed, and MyErrorInfo keeps what the first attempt set.
-            Dim MyNewConnection As New AdomdConnection(CType(Me.ActiveConnection, AdomdConnection))
+            MyNewConnection = New AdomdConnection(CType(Me.ActiveConnection, AdomdConnection))
             If MyNewConnection.State = ConnectionState.Closed Then
                 MyNewConnection.Open()
             End If
             If MyNewConnection.State = ConnectionState.Open Then
+                Dim MyOldConnection As AdomdConnection = Me.mvarConnection
                 Me.mvarConnection = MyNewConnection
+                MyNewConnection = Nothing
+                If MyOldConnection IsNot Nothing Then MyOldConnection.Dispose()
                 Me.mvarConnection.RefreshMetadata()
                 If (Not Me.mvarConnection.Cubes Is Nothing) AndAlso (Me.mvarConnection.Cubes.Count > 0) Then
                     Dim MyDatabase As CubeDef
@@ -169,12 +174,15 @@ Public Class AdomdDatabase
                             MyCubeNew = New Cydalio.Connectors.Olap.AdomdCube(Me, MyDatabase.Name)
                             Me.SetAdomdDefinition(MyDatabase, MyCubeNew)
                             MyCubeNew.ResetConnection()
+                            If Me.mvarCubes Is Nothing Then Me.mvarCubes = New Cubes(Me)
                             Me.mvarCubes.Add(MyCubeNew)
                         End If
                     Next
                 End If
             End If
         Catch ex As Exception
+        Finally
+            If MyNewConnection IsNot Nothing Then MyNewConnection.Dispose()
         End Try
     End Sub
     Private ReadOnly Property SessionID() As String
@@ -220,8 +228,8 @@ Public Class AdomdDatabase
         ' it is set True below only for CubeType.Cube.
         MyCube.IsCube = False
         Try
-            Me.SetProperty("IsCube", GetType(DateTime), myAdomdCube.LastProcessed)
-            Me.SetProperty("IsCube", GetType(DateTime), myAdomdCube.LastUpdated)
+            MyCube.OlapProperties.SetProperty("LastProcessed", GetType(DateTime), myAdomdCube.LastProcessed)
+            MyCube.OlapProperties.SetProperty("LastUpdated", GetType(DateTime), myAdomdCube.LastUpdated)
         Catch ex As Exception
         End Try
         Dim IsServerCube As Boolean = myAdomdCube.Type = Microsoft.AnalysisServices.AdomdClient.CubeType.Cube
