@@ -292,7 +292,12 @@ Public Class AdomdMDXResult
                 If Me.BackgroundWorker.WorkerSupportsCancellation Then
                     Me.BackgroundWorker.CancelAsync()
                 End If
-                Me.BackgroundWorker.RunWorkerAsync()
+                Try
+                    Me.BackgroundWorker.RunWorkerAsync()
+                Catch ex As InvalidOperationException
+                    mvarLastError = New ApplicationError(ErrorTypeEnum.HighAlert, ErrorSeverityEnum.Error, ex, Me.GetType.Name)
+                    RaiseEvent ExecuteError(Me)
+                End Try
             ElseIf Not Me.IsBusy Then
                 ExecuteCommand()
             End If
@@ -320,21 +325,18 @@ Public Class AdomdMDXResult
             ' For server types other than None the open connection is closed as well. With None
             ' only the command is cancelled.
             If Me.Server.ServerType <> OlapServerType.None Then
-                If Not mvarCommand Is Nothing Then
-                    mvarCommand.Cancel()
-                    mvarCommand.Dispose()
-                    ' Clearing the field lets the end-of-run cleanup skip the command that was
-                    ' already disposed.
-                    mvarCommand = Nothing
+                Dim runningCommand As AdomdCommand = mvarCommand
+                If Not runningCommand Is Nothing Then
+                    ' The worker disposes the command in its end-of-run cleanup.
+                    runningCommand.Cancel()
                 End If
                 If Not mvarConnection Is Nothing AndAlso mvarConnection.State = System.Data.ConnectionState.Open Then
                     mvarConnection.Close()
                 End If
             Else
-                If Not mvarCommand Is Nothing Then
-                    mvarCommand.Cancel()
-                    mvarCommand.Dispose()
-                    mvarCommand = Nothing
+                Dim runningCommand As AdomdCommand = mvarCommand
+                If Not runningCommand Is Nothing Then
+                    runningCommand.Cancel()
                 End If
 
             End If
@@ -423,6 +425,7 @@ Public Class AdomdMDXResult
                     mvarLastError = New ApplicationError(ErrorTypeEnum.HighAlert, ErrorSeverityEnum.Error, ex, Me.GetType.Name)
             End Select
         Catch ex As AdomdConnectionException
+            mvarLastError = New ApplicationError(ErrorTypeEnum.HighAlert, ErrorSeverityEnum.Error, ex, Me.GetType.Name)
             ' Only a local cube is retried: up to five reopen attempts, then the query runs once
             ' more through ExecuteLocalCubeCommand.
             If Not Me.Cube Is Nothing AndAlso Not Me.Server Is Nothing AndAlso Me.Server.IsLocalCube Then
@@ -438,6 +441,7 @@ Public Class AdomdMDXResult
                         mvarAttempts += 1
                     Loop While mvarAttempts <= 5
                     If mvarConnection.State = Data.ConnectionState.Open Then
+                        mvarLastError = Nothing
                         ExecuteLocalCubeCommand()
                     End If
                 End If
@@ -594,8 +598,8 @@ Public Class AdomdMDXResult
         ' only by OnRunWorkerCompleted, from e.Result.
         Dim mvarCellSet As Microsoft.AnalysisServices.AdomdClient.CellSet
 
-        ' Cancellation is checked only before the query starts. Once ExecuteCellSet is running,
-        ' CancelQuery stops it by cancelling the shared command.
+        ' Cancellation is checked before the query starts and again after it ends. Once
+        ' ExecuteCellSet is running, CancelQuery stops it by cancelling the shared command.
         If Me.BackgroundWorker.CancellationPending Then
             If Not (mvarCommand Is Nothing) Then
                 mvarCommand.Cancel()
@@ -690,6 +694,11 @@ Public Class AdomdMDXResult
         End If
         If Not mvarConnection Is Nothing AndAlso mvarConnection.State = Data.ConnectionState.Open Then
             mvarConnection.Close()
+        End If
+
+        If Me.BackgroundWorker.CancellationPending Then
+            e.Cancel = True
+            Return Nothing
         End If
 
         Return mvarCellSet
