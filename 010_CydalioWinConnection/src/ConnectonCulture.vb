@@ -123,7 +123,7 @@ Public Class ConnectonCulture
                 Case LanguageEnum.Hungarian
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("hu-HU")
                 Case LanguageEnum.Slovenian
-                    mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("sl-SL")
+                    mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("sl-SI")
                 Case LanguageEnum.Malay_Brunei
                     mvarCulture = Globalization.CultureInfo.CreateSpecificCulture("ms-BN")
                 Case LanguageEnum.Malay_Malaysia
