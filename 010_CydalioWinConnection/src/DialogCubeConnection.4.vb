@@ -203,7 +203,7 @@ Partial Public Class DialogCubeConnection
             Exit Sub
         End If
 
-        bOK = chkIntegratedSecurity.Checked
+        bOK = Not chkIntegratedSecurity.Checked
         If bOK Then
             TextBoxUsername.Enabled = True
             TextBoxPassword.Enabled = True
@@ -249,10 +249,10 @@ Partial Public Class DialogCubeConnection
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Select Cube", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-        ' Exceptions are swallowed above, so this line also runs after a failure.
+        ' Exceptions are caught above, so this line also runs after a failure.
         Me.Cursor = Cursors.Default
 
     End Sub
