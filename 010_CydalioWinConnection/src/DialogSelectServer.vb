@@ -373,12 +373,12 @@ Partial Public Class DialogSelectServer
                 Next
             Loop
 
-            ' Free the buffer and complete the enumeration
-            Marshal.FreeHGlobal(lpBuffer)
-            result = Mprdll.WNetCloseEnum(hEnum)
-
         Catch ex As Exception
             ' Something went wrong
+        Finally
+            ' Free the buffer and complete the enumeration
+            If lpBuffer <> IntPtr.Zero Then Marshal.FreeHGlobal(lpBuffer)
+            If hEnum <> IntPtr.Zero Then result = Mprdll.WNetCloseEnum(hEnum)
         End Try
 
     End Sub
@@ -755,7 +755,7 @@ Partial Public Class DialogSelectServer
     End Sub
 
     Private Sub OnMeKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = System.Windows.Forms.Keys.Enter Then
+        If e.KeyCode = System.Windows.Forms.Keys.Enter AndAlso ButtonOK.Enabled Then
             OnButtonOkClick(Nothing, EventArgs.Empty)
 
         ElseIf e.KeyCode = System.Windows.Forms.Keys.Escape Then
