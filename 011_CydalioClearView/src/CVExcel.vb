@@ -126,7 +126,7 @@ Public Class CVExcel
                         aColPivotRange = aPivotTable.FixedColPivotRanges.ItemByRow(j, i)
                         If Not aColPivotRange Is Nothing Then
                             aCellRange = New XLCellRange(aColPivotRange.RowFrom - aPivotTable.StartRow, aColPivotRange.RowTo - aPivotTable.StartRow, aColPivotRange.ColumnFrom - aPivotTable.StartColumn, aColPivotRange.ColumnTo - aPivotTable.StartColumn)
-                            If Not aSheet.MergedCells Is Nothing AndAlso aSheet.MergedCells.Count > 0 Then
+                            If Not aSheet.MergedCells Is Nothing Then
                                 If Not aSheet.MergedCells.Contains(aCellRange) Then aSheet.MergedCells.Add(aCellRange)
                             End If
                         Else
@@ -176,7 +176,7 @@ Public Class CVExcel
                         aRowPivotRange = aPivotTable.FixedRowPivotRanges.GetFixedRowItem(j, i)
                         If Not aRowPivotRange Is Nothing Then
                             aCellRange = New XLCellRange(aRowPivotRange.RowFrom - aPivotTable.StartRow, aRowPivotRange.RowTo - aPivotTable.StartRow, aRowPivotRange.ColumnFrom - aPivotTable.StartColumn, aRowPivotRange.ColumnTo - aPivotTable.StartColumn)
-                            If Not aSheet.MergedCells Is Nothing AndAlso aSheet.MergedCells.Count > 0 Then
+                            If Not aSheet.MergedCells Is Nothing Then
                                 If Not aSheet.MergedCells.Contains(aCellRange) Then aSheet.MergedCells.Add(aCellRange)
                             End If
                         Else
@@ -218,9 +218,6 @@ Public Class CVExcel
                     Else
                         aStyle = GetStyleFromFlexCell(aFlexCellRange.StyleDisplay, "D", aPivotTable.GetFormatString(j, i))
                     End If
-                    If Not String.IsNullOrEmpty(aStyle.Format) Then
-                        aStyle.Format = XLStyle.FormatDotNetToXL(aStyle.Format)
-                    End If
                     If Not aStyle Is Nothing Then
                         ' Styles are cached and shared, so setting WordWrap here changes every
                         ' cell that shares this style, including cells written earlier.
@@ -256,7 +253,7 @@ Public Class CVExcel
 
         If aPivotTable.StartRow > 0 AndAlso aSheet.Rows.Count > 0 Then
             For i = 0 To aPivotTable.StartRow - 1
-                aSheet.Rows.RemoveAt(i)
+                aSheet.Rows.RemoveAt(0)
             Next i
         End If
 
@@ -301,11 +298,11 @@ Public Class CVExcel
                     'If it is in use -> we need to find a new number for this sheetname
                     MySheetName = MySheetName.Substring(0, Math.Min(25, MySheetName.Length))
                     Dim m As Integer
+                    Dim sBaseName As String = MySheetName
                     For m = 1 To 100000
-                        ' Each attempt appends m to the previous attempt rather than to the base
-                        ' name, so with a base name of Sales the tries run Sales1, Sales12,
-                        ' Sales123 and so on.
-                        MySheetName = MySheetName & m.ToString
+                        ' Each attempt appends m to the base name, so with a base name of Sales
+                        ' the tries run Sales1, Sales2, Sales3 and so on.
+                        MySheetName = sBaseName & m.ToString
                         'See if the name is free...
                         bNameClash = False
                         For i = 0 To Me.Sheets.Count - 1
@@ -517,7 +514,7 @@ Public Class CVExcel
             If Not MyStyle.BackColor.ToArgb = SystemColors.Window.ToArgb Then
                 .BackColor = MyStyle.BackColor
             End If
-            If Not MyStyle.ForeColor.ToArgb = SystemColors.Window.ToArgb Then
+            If Not MyStyle.ForeColor.ToArgb = SystemColors.WindowText.ToArgb Then
                 .ForeColor = MyStyle.ForeColor
             End If
 
@@ -687,7 +684,8 @@ Public Class CVExcel
 
     ''' <summary>
     ''' Writes a flex cell's display text into an Excel cell. "12.5%" is stored as 0.125. A numeric
-    ''' text without "%" leaves the cell's existing value untouched. Anything else is stored as the
+    ''' text without "%" leaves the cell's existing value untouched, and an empty cell gets the
+    ''' number. Anything else is stored as the
     ''' display text.
     ''' </summary>
     Private Sub SetCellValue(ByVal MyRange As C1.Win.C1FlexGrid.CellRange, ByVal MyCell As XLCell, Optional ByVal MyCheckNumeric As Boolean = True, Optional ByVal MyCheckImage As Boolean = False)
@@ -713,6 +711,8 @@ Public Class CVExcel
                 ' it already held.
                 If bIsPercentage AndAlso CDbl(sValue) <> 0 Then
                     MyCell.Value = CDbl(sValue) / 100
+                ElseIf Not bIsPercentage AndAlso MyCell.Value Is Nothing Then
+                    MyCell.Value = CDbl(sValue)
                 End If
             Else
                 MyCell.Value = MyRange.DataDisplay
