@@ -235,9 +235,9 @@ Namespace Global.Cydalio.ClearView
                     End If
 
                     ' When UniqueName2 is set, MyPivotMeasure holds the result of the UniqueName2
-                    ' lookup, not the first one. The graph is skipped only when neither this value
-                    ' nor the first set holds a measure.
-                    If MyPivotMeasure Is Nothing AndAlso MyPivotMeasures.Count <= 0 Then
+                    ' lookup, not the first one. The graph is skipped when the first set holds no
+                    ' measure.
+                    If MyPivotMeasures.Count <= 0 Then
                         Exit Sub
                     End If
 
