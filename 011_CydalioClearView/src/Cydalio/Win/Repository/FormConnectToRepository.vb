@@ -210,7 +210,7 @@ Public Class FormConnectToRepository
 
             ' DialogOk comes from Authenticated, not from the value AuthenticateUser returned into
             ' bOk.
-            mvarDialogOk = mvarRepository.Authenticated
+            mvarDialogOk = ((mvarRepository IsNot Nothing) AndAlso mvarRepository.Authenticated)
         End If
 
         bOk = Me.mvarDialogOk
