@@ -185,6 +185,7 @@ Public Class FormRepositoryReport
                 End If
             End If
         Catch Ex As Exception
+            System.Windows.Forms.MessageBox.Show(Me, Ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
