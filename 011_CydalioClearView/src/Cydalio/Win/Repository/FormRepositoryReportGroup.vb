@@ -136,6 +136,8 @@ Public Class FormRepositoryReportGroup
 
         Catch ex As Exception
 
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+
         End Try
 
 
