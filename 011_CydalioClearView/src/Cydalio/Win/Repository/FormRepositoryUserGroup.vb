@@ -119,7 +119,7 @@ Public Class FormRepositoryUserGroup
                 End If
             End If
         Catch ex As Exception
-            Dim myException As Exception = ex
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' DialogOk is True only when a group exists; if AddUserGroup throws or returns Nothing,
