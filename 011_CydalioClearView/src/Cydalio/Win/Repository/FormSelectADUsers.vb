@@ -212,8 +212,8 @@ Public Class FormSelectADUsers
         Dim myADUser As ADUser
 
         Try
-            Dim myEntry As New DirectoryEntry("LDAP://" & Environment.UserDomainName)
-            Dim mySearcher As New DirectorySearcher(myEntry)
+            Using myEntry As New DirectoryEntry("LDAP://" & Environment.UserDomainName)
+            Using mySearcher As New DirectorySearcher(myEntry)
             mySearcher.Filter = "(objectClass=User)"
 
             mySearcher.SizeLimit = Int32.MaxValue
@@ -232,6 +232,7 @@ Public Class FormSelectADUsers
             Dim mySearchResultColl As System.DirectoryServices.SearchResultCollection
 
             mySearchResultColl = mySearcher.FindAll()
+            Using mySearchResultColl
 
             ' Handle No users found
             If mySearchResultColl Is Nothing Then
@@ -293,8 +294,11 @@ Public Class FormSelectADUsers
                 myEntry.Close()
 
             End If
+            End Using
+            End Using
+            End Using
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         myRootNode.Expand()
@@ -324,6 +328,13 @@ Public Class FormSelectADUsers
         mvarSelectedNode = e.Node
 
         ButtonOK.Enabled = mvarSelectedNode.Tag.GetType Is GetType(ADUser)
+
+    End Sub
+
+    Private Sub tvCubes_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles tvCubes.AfterSelect
+
+        ButtonOK.Enabled = e.Node IsNot Nothing AndAlso e.Node.Tag IsNot Nothing AndAlso e.Node.Tag.GetType Is GetType(ADUser)
+        mvarSelectedNode = If(ButtonOK.Enabled, e.Node, Nothing)
 
     End Sub
 
