@@ -214,7 +214,7 @@ Public Class FormSelectRepositoryReportGroup
     End Property
 
     ''' <summary>
-    ''' Reflects the clicked node whether or not Accept was used, so DialogOk is what tells an
+    ''' Reflects the selected node whether or not Accept was used, so DialogOk is what tells an
     ''' accepted choice apart. Returns Nothing unless the node's Tag is exactly a ReportGroup.
     ''' </summary>
     Public ReadOnly Property ReportGroup() As PowerPanels.Repositories.ReportGroup
@@ -289,6 +289,17 @@ Public Class FormSelectRepositoryReportGroup
         mvarSelectedNode = DirectCast(e.Node, TreeNode)
 
         ' This is an exact type match, so a subclass of ReportGroup would not enable Accept.
+        Me.ButtonOK.Enabled = mvarSelectedNode.Tag.GetType Is GetType(PowerPanels.Repositories.ReportGroup)
+    End Sub
+    Private Sub tvDataSources_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvDataSources.AfterSelect
+        ' Keeps the selection in step with keyboard navigation as well as mouse clicks.
+        If e.Node Is Nothing OrElse e.Node.Tag Is Nothing Then
+            mvarSelectedNode = Nothing
+            Me.ButtonOK.Enabled = False
+            Return
+        End If
+
+        mvarSelectedNode = e.Node
         Me.ButtonOK.Enabled = mvarSelectedNode.Tag.GetType Is GetType(PowerPanels.Repositories.ReportGroup)
     End Sub
 
