@@ -28,6 +28,8 @@ Public Class FormSelectUserGroup
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        Me.KeyPreview = True
+
         mvarPowerPanelsRepository = MyPowerPanelsRepository
 
         ' Replaces the designer's empty ImageList16. Initialise later hands this list to the
