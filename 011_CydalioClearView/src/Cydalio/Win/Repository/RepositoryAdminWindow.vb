@@ -237,12 +237,18 @@ Public Class RepositoryAdminWindow
         ' GetManifestResourceStream returns Nothing when no resource has this exact manifest name,
         ' and the Icon constructor then throws.
         ThisStream = thisAssembly.GetManifestResourceStream("Network.Network.ico")
-        ThisIcon = New Icon(ThisStream)
         Try
-            AlphaImagelist.AddFromImage(ThisIcon, Me.ImageListRepository)
+            ThisIcon = New Icon(ThisStream)
+            Try
+                AlphaImagelist.AddFromImage(ThisIcon, Me.ImageListRepository)
+            Finally
+                If ThisIcon IsNot Nothing Then
+                    ThisIcon.Dispose()
+                End If
+            End Try
         Finally
-            If ThisIcon IsNot Nothing Then
-                ThisIcon.Dispose()
+            If ThisStream IsNot Nothing Then
+                ThisStream.Dispose()
             End If
         End Try
 
