@@ -217,7 +217,9 @@ Partial Public Class DAXReportEditor
 
             executingAssembly = System.Reflection.Assembly.GetExecutingAssembly()
             iconStream = executingAssembly.GetManifestResourceStream("PowerPanels24.ico")
-            formIcon = New System.Drawing.Icon(iconStream)
+            Using iconStream
+                formIcon = New System.Drawing.Icon(iconStream)
+            End Using
 
             If Not formIcon Is Nothing Then
                 Me.Icon = formIcon
