@@ -73,8 +73,8 @@ Partial Public Class DataOlapReport
 
 #Region " Time Functions "
     ''' <summary>
-    ''' Only PeriodsToDate carries the member as its Tag and gets a submenu; the other four
-    ''' entries rely on their click handlers alone.
+    ''' PeriodsToDate, ParallelPeriod and LastPeriods carry the member as their Tag; only
+    ''' PeriodsToDate gets a submenu, and the other two entries rely on their click handlers alone.
     ''' </summary>
     Private Sub PrepareTimeFunctions(ByRef MyMenu As System.Windows.Forms.ToolStripMenuItem, ByVal MyOwner As Member)
         Dim mnuTime As System.Windows.Forms.ToolStripMenuItem
@@ -85,10 +85,12 @@ Partial Public Class DataOlapReport
         MyMenu.DropDownItems.Add(mnuTime)
 
         mnuTime = New System.Windows.Forms.ToolStripMenuItem("ParallelPeriod...")
+        mnuTime.Tag = MyOwner
         AddHandler mnuTime.Click, AddressOf OnParallelPeriodClick
         MyMenu.DropDownItems.Add(mnuTime)
 
         mnuTime = New System.Windows.Forms.ToolStripMenuItem("LastPeriods...")
+        mnuTime.Tag = MyOwner
         AddHandler mnuTime.Click, AddressOf OnLastPeriodsClick
         MyMenu.DropDownItems.Add(mnuTime)
 
@@ -108,6 +110,7 @@ Partial Public Class DataOlapReport
         Dim mnuTime As System.Windows.Forms.ToolStripMenuItem
 
         mnuTime = New System.Windows.Forms.ToolStripMenuItem("ParallelPeriod...")
+        mnuTime.Tag = MyOwner
         AddHandler mnuTime.Click, AddressOf OnParallelPeriodClick
         MyMenu.DropDownItems.Add(mnuTime)
     End Sub

@@ -181,6 +181,7 @@ Partial Public Class DataOlapReport : Inherits ListView : Implements ISuperToolT
             MyMenuItem.Tag = MyMember
 
             MyParallelPeriodMenu = New ToolStripMenuItem("ParallelPeriod...")
+            MyParallelPeriodMenu.Tag = MyMember
             AddHandler MyParallelPeriodMenu.Click, AddressOf OnParallelPeriodClick
 
             MyMenuItem.DropDownItems.Add(MyParallelPeriodMenu)
