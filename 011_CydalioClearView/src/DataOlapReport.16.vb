@@ -18,9 +18,7 @@ Partial Public Class DataOlapReport
     Private Sub OnMenuDelete(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuDelete.Click
         Me.BeginUpdate()
         Try
-            If Me.Items Is Nothing Then Exit Sub
-            If Me.Items.Count <= 0 Then Exit Sub
-            If Me.SelectedItems.Count > 0 Then
+            If Me.Items IsNot Nothing AndAlso Me.Items.Count > 0 AndAlso Me.SelectedItems.Count > 0 Then
                 Dim lvi As ListViewItem
                 For Each lvi In Me.SelectedItems
                     Me.Items.Remove(lvi)
@@ -61,8 +59,8 @@ Partial Public Class DataOlapReport
         Dim o As Object
         Dim i As Integer
         Dim [next] As ListViewItem
-        ' Only acts when exactly one item is selected. The owner is still refreshed otherwise.
-        If Me.SelectedItems.Count = 1 Then
+        ' Only acts when exactly one item is selected and it can move that way. The owner is still refreshed otherwise.
+        If Me.SelectedItems.Count = 1 AndAlso Not (MoveUp AndAlso Me.SelectedItems(0).Index = 0) AndAlso Not (Not MoveUp AndAlso Me.SelectedItems(0).Index = Me.Items.Count - 1) Then
             ' The item is cloned before removal and the clone is inserted, so the moved entry
             ' is a new ListViewItem; code holding the old item no longer finds it in the list.
             o = Me.SelectedItems(0).Clone
