@@ -46,6 +46,7 @@ Partial Public Class DataOlapReport
         Dim RangeDescendantsMenu As ToolStripMenuItem
         Dim RangeMenuItem As ToolStripMenuItem
         Dim LastChildMember As CVMember
+        Dim SearchLevel As Level
 
         ' This is cleared before any early exit, so an empty or unusable selection never shows
         ' items left over from an earlier one.
@@ -96,7 +97,7 @@ Partial Public Class DataOlapReport
                                 PopupMenu.Items.Add(MenuItem)
                             End If
 
-                            If PopupMenu.Items.Count = 1 Then
+                            If PopupMenu.Items.Count > 0 Then
                                 PopupMenu.Items.Add(New ToolStripSeparator)
                             End If
 
@@ -119,6 +120,7 @@ Partial Public Class DataOlapReport
                             ' already covered by Children, FirstChild and LastChild. For example,
                             ' with Year > Quarter > Month > Day and Year selected, the submenu
                             ' lists Month and Day.
+                            SearchLevel = MemberLevel
                             MemberLevel = MemberLevel.ChildLevel
                             Do While MemberLevel IsNot Nothing
                                 ' The submenu is created only when at least one deeper level
@@ -151,7 +153,7 @@ Partial Public Class DataOlapReport
                                 PopupMenu.Items.Add(New ToolStripSeparator)
 
                                 MenuItem = New ToolStripMenuItem(My.Resources.SearchMembers & "...", Me.ParentReport.Icons.GetImage(8), New EventHandler(AddressOf OnMenuSearchMembers))
-                                MenuItem.Tag = MemberLevel
+                                MenuItem.Tag = SearchLevel
                                 PopupMenu.Items.Add(MenuItem)
                             End If
                         End If
@@ -184,7 +186,7 @@ Partial Public Class DataOlapReport
                                 PopupMenu.Items.Add(LevelMenuItem)
                             End If
 
-                            If PopupMenu.Items.Count = 1 Then
+                            If PopupMenu.Items.Count > 0 Then
                                 PopupMenu.Items.Add(New ToolStripSeparator)
                             End If
 
@@ -206,6 +208,7 @@ Partial Public Class DataOlapReport
                             ' Unlike the member case, this loop starts at the child level, so the
                             ' submenu includes it. For example, with Year > Quarter > Month and
                             ' Year selected, it lists Quarter and Month.
+                            SearchLevel = CurrentLevel
                             Do While CurrentLevel IsNot Nothing
                                 If LevelDescendantsMenu Is Nothing Then
                                     LevelDescendantsMenu = New ToolStripMenuItem("Descendants")
@@ -233,7 +236,7 @@ Partial Public Class DataOlapReport
                                 PopupMenu.Items.Add(New ToolStripSeparator)
 
                                 LevelMenuItem = New ToolStripMenuItem(My.Resources.SearchMembers & "...", Me.ParentReport.Icons.GetImage(8), New EventHandler(AddressOf OnMenuSearchMembers))
-                                LevelMenuItem.Tag = CurrentLevel
+                                LevelMenuItem.Tag = SearchLevel
                                 PopupMenu.Items.Add(LevelMenuItem)
                             End If
                         End If
@@ -300,6 +303,10 @@ Partial Public Class DataOlapReport
                                 RangeLevel = Nothing
                             End If
                         Loop
+
+                        If RangeDescendantsMenu IsNot Nothing Then
+                            PopupMenu.Items.Add(RangeDescendantsMenu)
+                        End If
                     End If
             End Select
         Else
