@@ -87,7 +87,9 @@ Partial Class DataRankAnalysis
         Dim Index As Integer
         Dim IsSingle As Boolean
 
-        IsSingle = (Me.SelectedItems.Count = 1)
+        IsSingle = (Me.SelectedItems.Count = 1) AndAlso _
+                   Not (MoveUp AndAlso Me.SelectedItems(0).Index = 0) AndAlso _
+                   Not (Not MoveUp AndAlso Me.SelectedItems(0).Index = Me.Items.Count - 1)
 
         If IsSingle Then
 
