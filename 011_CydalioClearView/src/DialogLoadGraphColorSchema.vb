@@ -85,6 +85,7 @@ Public Class DialogLoadGraphColorSchema
     Catch ex As Exception
       Dim MyException As Exception
       MyException = ex
+      MessageBox.Show(ex.Message)
     End Try
 
     ' EndUpdate sits outside the Try, so the list leaves update mode even if reading the styles
