@@ -50,6 +50,7 @@ Public Class DialogLoadPivotStyle
                 Next
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         ' This is kept outside the Try so drawing resumes even when loading the styles fails part
         ' way.
@@ -111,6 +112,9 @@ Public Class DialogLoadPivotStyle
             If Me.mvarSelectedListItem.Tag Is Nothing Then Exit Sub
             If Not Me.mvarSelectedListItem.Tag.GetType Is GetType(SolutionPivotStyle) Then Exit Sub
             Me.Caller.SolutionClient.UnRegisterPivotStyle(CType(mvarSelectedListItem.Tag, SolutionPivotStyle).Name)
+            mvarSelectedListItem = Nothing
+            Me.ButtonOK.Enabled = False
+            Me.ButtonDelete.Enabled = False
             ' The list is rebuilt from the solution so the deleted style disappears.
             Me.Initialise()
         Catch ex As Exception
