@@ -67,10 +67,16 @@ Public Class DialogOpenSolution
         ' === user selects the folder
         ' === check if the folder has correct structure
         Dim MyLocation As String = Nothing
-        Dim MyRepository As New DirectoryInfo(ItemLocation)
+        Dim MyRepository As DirectoryInfo = Nothing
+        Try
+            MyRepository = New DirectoryInfo(ItemLocation)
+
+        Catch ex As Exception
+
+        End Try
         ' Only the folder's existence is tested; on failure the dialog stays open so the path can
         ' be corrected.
-        If MyRepository.Exists = False Then
+        If MyRepository Is Nothing OrElse MyRepository.Exists = False Then
             MyLocation = "Solution is not valid." & vbCr & vbLf
             MyLocation = MyLocation & "'" & ItemLocation & "'" & vbCr & vbLf
             MessageBox.Show(MyLocation, "Open solution", MessageBoxButtons.OK, MessageBoxIcon.Information)
