@@ -372,18 +372,18 @@ Public Class DialogSave
         If myArray Then
             mySolutionFolders.Add(mySolutionFolder)
         End If
-        myArray = Not tvLocation.SelectedNode Is Nothing
+        myArray = Not mvarSelectedNode Is Nothing
         If Not myArray Then Exit Sub
         ' A node that has not been loaded yet will read the new folder from the parent's
         ' collection when it is expanded. Adding it here as well would list it twice.
-        myValue = tvLocation.SelectedNode.GetNodeCount(False) = 1 AndAlso tvLocation.SelectedNode.Nodes.Item(0).Text = "_node_Dummy_"
+        myValue = mvarSelectedNode.GetNodeCount(False) = 1 AndAlso mvarSelectedNode.Nodes.Item(0).Text = "_node_Dummy_"
         If myValue Then Exit Sub
         myTreeNode = New TreeNode(mySolutionFolder.DisplayName)
         myTreeNode.ImageIndex = 9
         myTreeNode.SelectedImageIndex = 9
         myTreeNode.Tag = mySolutionFolder
         myTreeNode.Nodes.Add(New TreeNode("_node_Dummy_"))
-        tvLocation.SelectedNode.Nodes.Add(myTreeNode)
+        mvarSelectedNode.Nodes.Add(myTreeNode)
     End Sub
     Private Sub DialogPopupCreateFile_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Dim myBA As Boolean
@@ -434,5 +434,7 @@ Public Class DialogSave
             Case MySender Is RBAllSolution
                 Me.InitialiseControls()
         End Select
+        mvarSelectedNode = Nothing
+        UpdateButtonStatus()
     End Sub
 End Class
