@@ -281,7 +281,7 @@ Public Class DialogSelectGraphMeasures
         ' After a downward move onto a different measure, any other item whose tag UniqueName
         ' equals the moved measure's Name is sent to the end of the list. The clone itself is
         ' excluded.
-        If MySourceIndex < MyDestination.Index _
+        If MySourceIndex < MyInsertIndex - 1 _
         AndAlso MyMeasure.Name <> MyTargetMeasure.Name Then
             ' The upper bound Count leaves one slot more than the items, so every match fits.
             ReDim MyListitemArray(MyListviewsource.Items.Count)
