@@ -29,10 +29,10 @@ Public Class DialogSelectPivotGraphSeries
         mvarPivotGraph = MyPivotGraph2D
 
         Try
-            ButtonHelp.Image = My.Resources.PowerPanels.ELEMENT_HELP
-            ButtonOK.Image = My.Resources.PowerPanels.ELEMENT_ACCEPT
-            ButtonCancel.Image = My.Resources.PowerPanels.ELEMENT_CANCEL
-            Me.Icon = My.Resources.PowerPanels.ELEMENT_SELECT
+            ButtonHelp.Text = My.Resources.PowerPanels.ELEMENT_HELP
+            ButtonOK.Text = My.Resources.PowerPanels.ELEMENT_ACCEPT
+            ButtonCancel.Text = My.Resources.PowerPanels.ELEMENT_CANCEL
+            Me.Text = My.Resources.PowerPanels.ELEMENT_SELECT
         Catch Ex As Exception
 
         End Try
