@@ -191,6 +191,16 @@ Public Class DialogLoadGraphColorSchema
   ''' click clears it and disables both buttons, and they are enabled again only when the item under
   ''' the mouse carries a SolutionGraphColorSchema in its Tag.
   ''' </summary>
+  Private Sub lvSelectedMembers_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvSelectedMembers.ItemSelectionChanged
+
+    ' Keyboard navigation moves the selection as a click does.
+    If Not e.IsSelected Then Exit Sub
+    mvarSelectedListItem = e.Item
+    Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(SolutionGraphColorSchema)
+    Me.ButtonDelete.Enabled = Me.ButtonOK.Enabled
+
+  End Sub
+
   Private Sub lvSelectedMembers_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvSelectedMembers.MouseDown
 
     Me.ButtonOK.Enabled = False

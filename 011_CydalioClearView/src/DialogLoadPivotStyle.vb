@@ -148,6 +148,14 @@ Public Class DialogLoadPivotStyle
         Me.ButtonDelete.Enabled = True
     End Sub
 
+    Private Sub lvSelectedMembers_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvSelectedMembers.ItemSelectionChanged
+        ' Keyboard navigation moves the selection as a click does.
+        If Not e.IsSelected Then Exit Sub
+        mvarSelectedListItem = e.Item
+        Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(SolutionPivotStyle)
+        Me.ButtonDelete.Enabled = Me.ButtonOK.Enabled
+    End Sub
+
     Private Sub lvSelectedMembers_Resize(ByVal MySender As Object, ByVal e As System.EventArgs) Handles lvSelectedMembers.Resize
         Try
             Me.lvSelectedMembers.Columns(0).Width = Me.lvSelectedMembers.Width - 16

@@ -133,6 +133,14 @@ Public Class DialogSave
         End If
         UpdateButtonStatus()
     End Sub
+    Private Sub tvLocation_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles mvarTreeView.AfterSelect
+        ' Keyboard navigation moves the selection as a click does.
+        mvarSelectedNode = Nothing
+        If Not e.Node Is Nothing AndAlso Not e.Node.Tag Is Nothing Then
+            mvarSelectedNode = e.Node
+        End If
+        UpdateButtonStatus()
+    End Sub
     Private Sub OnButtonOkClick(ByVal MySender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         Dim myValue As String
         Dim mvarSolutionFolder As SolutionFolder

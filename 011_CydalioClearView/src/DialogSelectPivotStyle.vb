@@ -161,5 +161,13 @@ Public Class DialogSelectPivotStyle
 
     End Sub
 
+    Private Sub tvAvailableMembers_AfterSelect(ByVal MySender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvAvailableMembers.AfterSelect
+
+        ' Keeps the selection and Accept state in step with keyboard navigation.
+        mvarSelectedNode = e.Node
+        Me.ButtonOK.Enabled = (mvarSelectedNode IsNot Nothing AndAlso mvarSelectedNode.Tag IsNot Nothing)
+
+    End Sub
+
 
 End Class

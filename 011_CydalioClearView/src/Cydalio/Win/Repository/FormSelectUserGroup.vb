@@ -321,6 +321,15 @@ Public Class FormSelectUserGroup
     ''' Any mouse button press first clears the selection. A click on blank space or a row without a
     ''' UserGroup tag therefore leaves Accept disabled.
     ''' </summary>
+    Private Sub lvSelectDataSource_ItemSelectionChanged(sender As Object, e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvSelectDataSource.ItemSelectionChanged
+
+        ' Keyboard navigation moves the selection as a click does.
+        If Not e.IsSelected Then Exit Sub
+        mvarSelectedListItem = e.Item
+        Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(UserGroup)
+
+    End Sub
+
     Private Sub lvSelectDataSource_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lvSelectDataSource.MouseDown
 
         Dim myValue As Boolean
