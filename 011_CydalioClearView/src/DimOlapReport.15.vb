@@ -183,9 +183,9 @@ Partial Public Class DimOlapReport
                     Case MySelectedMenu.OwnerItem Is MenuAddToColumns
                         OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.AddToColumns, MyDimensionObject)
                     Case MySelectedMenu.OwnerItem Is MenuAddToEditor
-                        OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.AddToEditor, CObj(MyDimension))
+                        OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.AddToEditor, MyDimensionObject)
                     Case MySelectedMenu.OwnerItem Is MenuAddToSubcube
-                        OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.AddToSubcube, CObj(MyDimension))
+                        OnRaisePropertyChangedEvent(Me, CubeObjectsSourceEnum.AddToSubcube, MyDimensionObject)
                 End Select
             End If
         End If
