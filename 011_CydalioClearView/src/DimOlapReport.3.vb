@@ -66,29 +66,29 @@ Partial Public Class DimOlapReport
         lIsParentChild = MyHierarchy.IsParentChildHierarchy
 
         ' Parent-child hierarchies get only a member-selection item, with no level list.
-        ' Unlike the path below, its Tag is the plain Hierarchy.
+        ' As in the path below, its Tag is a ParserHierarchy.
         If lIsParentChild Then
             If MenuAddToRows.Enabled Then
                 lGroupOfMenuItems = New ToolStripMenuItem(My.Resources.SelectMembers & "...", Nothing, New EventHandler(AddressOf Me.OnMenuAddToRows))
-                lGroupOfMenuItems.Tag = MyHierarchy
+                lGroupOfMenuItems.Tag = New Cydalio.OlapParser.ParserHierarchy(MyHierarchy)
                 MenuAddToRows.DropDownItems.Add(lGroupOfMenuItems)
             End If
 
             If MenuAddToColumns.Enabled Then
                 lGroupOfMenuItems = New ToolStripMenuItem(My.Resources.SelectMembers & "...", Nothing, New EventHandler(AddressOf Me.OnMenuAddToColumns))
-                lGroupOfMenuItems.Tag = MyHierarchy
+                lGroupOfMenuItems.Tag = New Cydalio.OlapParser.ParserHierarchy(MyHierarchy)
                 MenuAddToColumns.DropDownItems.Add(lGroupOfMenuItems)
             End If
 
             If MenuAddToSubcube.Enabled Then
                 lGroupOfMenuItems = New ToolStripMenuItem(My.Resources.SelectMembers & "...", Nothing, New EventHandler(AddressOf Me.OnMenuAddToSubcube))
-                lGroupOfMenuItems.Tag = MyHierarchy
+                lGroupOfMenuItems.Tag = New Cydalio.OlapParser.ParserHierarchy(MyHierarchy)
                 MenuAddToSubcube.DropDownItems.Add(lGroupOfMenuItems)
             End If
 
             If MenuAddToFilter.Enabled Then
                 lGroupOfMenuItems = New ToolStripMenuItem(My.Resources.SelectMembers & "...", Nothing, New EventHandler(AddressOf Me.OnMenuAddToFilter))
-                lGroupOfMenuItems.Tag = MyHierarchy
+                lGroupOfMenuItems.Tag = New Cydalio.OlapParser.ParserHierarchy(MyHierarchy)
                 MenuAddToFilter.DropDownItems.Add(lGroupOfMenuItems)
             End If
 
