@@ -99,7 +99,7 @@ Partial Public Class DimOlapReport
 
             'ClearView Request PP-750:Hide the children axis menu if current member is on the column/row axis
             'The issue is when switching between time keys the attributes doesn't get cleared when the TimeColumn unselects the columns
-            If bMenuRequired = True AndAlso (AxisIndex = PivotAxisIndex.Columns OrElse AxisIndex = PivotAxisIndex.Rows) Then
+            If bMenuRequired = True AndAlso (CurrentMemberAxisIndex = PivotAxisIndex.Columns OrElse CurrentMemberAxisIndex = PivotAxisIndex.Rows) Then
                 bMenuRequired = False
             End If
 
