@@ -61,6 +61,9 @@ Partial Public Class DimOlapReport
         MenuAddToRows.Checked = False
         MenuAddToFilter.Checked = False
         MenuAddToColumns.Checked = False
+        MenuAddToRows.Enabled = True
+        MenuAddToColumns.Enabled = True
+        MenuAddToFilter.Enabled = True
         ' These axis items are shared across calls, so their dropdowns and Tag are reset to keep
         ' entries from an earlier member from piling up. The filter item never gets children here.
         MenuAddToRows.DropDownItems.Clear()
@@ -90,13 +93,15 @@ Partial Public Class DimOlapReport
         ' items.
         If MenuAddToRows.Checked AndAlso MenuAddToColumns.Checked Then Exit Sub
 
-        ' Checked now means "offer this axis", and it is overwritten on every pass, so only the
-        ' last hierarchy decides. A hierarchy on no axis offers both. With no hierarchies, both
-        ' stay unchecked and no add items appear.
+        ' Checked now means "offer this axis": an axis is offered only when every hierarchy of
+        ' the set is on it or on no axis. With no hierarchies, both stay unchecked and no add
+        ' items appear.
+        Dim isFirst As Boolean = True
         For Each h In MyMember.Hierarchies
             axisIndex = MyParserBuilder.GetPivotAxisIndex(h)
-            MenuAddToRows.Checked = (axisIndex = PivotAxisIndex.None OrElse axisIndex = PivotAxisIndex.Row)
-            MenuAddToColumns.Checked = (axisIndex = PivotAxisIndex.None OrElse axisIndex = PivotAxisIndex.Column)
+            MenuAddToRows.Checked = (isFirst OrElse MenuAddToRows.Checked) AndAlso (axisIndex = PivotAxisIndex.None OrElse axisIndex = PivotAxisIndex.Row)
+            MenuAddToColumns.Checked = (isFirst OrElse MenuAddToColumns.Checked) AndAlso (axisIndex = PivotAxisIndex.None OrElse axisIndex = PivotAxisIndex.Column)
+            isFirst = False
         Next h
 
         ' add to rows
