@@ -30,7 +30,7 @@ Partial Public Class DimOlapReport
         If MyMember Is Nothing Then Exit Sub
         If MyParserBuilder Is Nothing Then Exit Sub
         'Get the Index (rows or columns)
-        Dim MyIndex As PivotAxisIndex = WinOlapParserBuilder.FindMemberOnAnyPivot(MyParserBuilder, CubeName)
+        Dim MyIndex As PivotAxisIndex = WinOlapParserBuilder.FindMemberOnAnyPivot(MyParserBuilder, MyMember.Name)
         ' A Measures result enables both rows and columns. Filter is enabled only when the lookup
         ' finds no axis, so at most one of filter or rows/columns is ever on.
         MenuAddToRows.Enabled = (MyIndex = PivotAxisIndex.Measures OrElse MyIndex = PivotAxisIndex.Rows)
@@ -94,7 +94,7 @@ Partial Public Class DimOlapReport
         If MyMember Is Nothing Then Exit Sub
         If MyParserBuilder Is Nothing Then Exit Sub
         'Get the Index (rows or columns)
-        Dim MyIndex As PivotAxisIndex = WinOlapParserBuilder.FindMemberOnAnyPivot(MyParserBuilder, CubeName)
+        Dim MyIndex As PivotAxisIndex = WinOlapParserBuilder.FindMemberOnAnyPivot(MyParserBuilder, MyMember.Name)
         MenuAddToRows.Enabled = (MyIndex = PivotAxisIndex.Measures OrElse MyIndex = PivotAxisIndex.Rows)
         MenuAddToColumns.Enabled = (MyIndex = PivotAxisIndex.Measures OrElse MyIndex = PivotAxisIndex.Columns)
         MenuAddToFilter.Enabled = (MyIndex = PivotAxisIndex.None)
