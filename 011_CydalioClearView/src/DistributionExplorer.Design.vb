@@ -164,7 +164,7 @@ Partial Public Class DistributionExplorer
                 ' shows as "2.50 M". A maximum of zero or below falls back to "n".
                 If (.Max > 0 AndAlso .Max < 1000) Then
                     .AnnoFormatString = "#,#0.00"
-                ElseIf (.Max > 1000 AndAlso .Max < 1000000) Then
+                ElseIf (.Max >= 1000 AndAlso .Max < 1000000) Then
                     .AnnoFormatString = "#,#0,.00 K"
                 ElseIf .Max >= 1000000 Then
                     .AnnoFormatString = "#,#0,,.00 M"
