@@ -42,7 +42,7 @@ Partial Public Class DockMultiReport
                     ' name, gets the new language; other children are left unchanged.
                     Dim interface_ As Type = frm.GetType().GetInterface(GetType(Cydalio.Common.ILocalization).ToString)
                     If interface_ IsNot Nothing Then
-                        DirectCast(frm, Cydalio.Win.OLAP.Source.SheetSource).Languages = value
+                        DirectCast(frm, Cydalio.Common.ILocalization).Languages = value
                     End If
                 Next
             End If
