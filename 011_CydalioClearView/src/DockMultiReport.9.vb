@@ -22,8 +22,8 @@ Partial Public Class DockMultiReport
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function GetNativeMailFile() As String
-        ' Any exception thrown in this block ends at the empty-string return, so a failure
-        ' while building or saving the sheets never reaches the caller.
+        ' Any exception thrown in this block is passed on to the caller, so a failure
+        ' while building or saving the sheets is not returned as an empty string.
         Try
             Dim solutionFilename As String = String.Empty
             If mvarSolutionFile IsNot Nothing Then
@@ -160,6 +160,7 @@ Partial Public Class DockMultiReport
 
             End If
         Catch ex As Exception
+            Throw
         End Try
         Return String.Empty
     End Function
