@@ -136,8 +136,8 @@ Partial Public Class DockStartPage
             End If
 
             mvarMenuRename.Enabled = True
-            ' Move left needs an index of at least 2, so the nodes at 0 and 1 never get it.
-            mvarMenuMoveLeft.Enabled = e.Node.Index > 1
+            ' Move left needs an index of at least 1, so the node at 0 never gets it.
+            mvarMenuMoveLeft.Enabled = e.Node.Index > 0
             ' The last sibling cannot move right. With 4 siblings, index 3 is disabled.
             mvarMenuMoveRight.Enabled = e.Node.Index < e.Node.Parent.Nodes.Count - 1
             mvarMenuMoveLeft.Tag = e.Node
