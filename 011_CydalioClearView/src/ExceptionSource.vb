@@ -170,7 +170,7 @@ Public Class ExceptionSource
             Dim myExceptionCell As Cydalio.Olap.Data.IExceptionCell
 
             ' ExceptionCells must be a List(Of IExceptionCell). Any other type fails the cast
-            ' and lands in the Catch, leaving only the header rows.
+            ' and lands in the Catch, which empties the grid and traces the error.
             For Each myExceptionCell In CType(MyException.ExceptionCells, List(Of Cydalio.Olap.Data.IExceptionCell))
                 Me(NoOfLeafChildrenBelow, 2) = myExceptionCell.Value
                 ' The cell object is kept as user data so the second loop can read its caption
@@ -242,6 +242,11 @@ Public Class ExceptionSource
             Next
 
         Catch ex As Exception
+            Me.Rows.Count = 0
+            Me.Rows.Fixed = 0
+            Me.Cols.Count = 0
+            Me.Cols.Fixed = 0
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
         ' This sits outside the Try and the Catch swallows everything, so every BeginUpdate
