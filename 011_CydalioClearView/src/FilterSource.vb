@@ -76,7 +76,7 @@ Partial Public Class FilterSource
 
         GridCommon.ClearGrid(Me)
         ' EndUpdate is outside the Try, so redrawing resumes even when the table is missing or
-        ' building the rows throws.
+        ' building the rows throws; such an error is traced.
         Me.BeginUpdate()
         Me.Styles.EmptyArea.BackColor = Common.Constants.SkinColorConstants.TableEmptyAreaBackColor(Me.ColorSchema)
         ' The two filter member styles must exist before they are read below. PrepareTableStyles
@@ -437,8 +437,7 @@ Partial Public Class FilterSource
             End Select
 
         Catch ex As Exception
-
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
         Me.EndUpdate()
@@ -749,7 +748,7 @@ Partial Public Class FilterSource
         Dim IsValid As Boolean
 
         ' Only a left-button release inside a cell acts. Any exception raised while handling it
-        ' ends the click with no message.
+        ' ends the click and its message is shown.
         IsValid = Not e.Button = System.Windows.Forms.MouseButtons.Left
         If IsValid Then Exit Sub
 
@@ -899,7 +898,7 @@ Partial Public Class FilterSource
             End If
 
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -1155,6 +1154,7 @@ Partial Public Class FilterSource
                     End Using
 
                     'The filter caption in the lower half
+                    MyFont.Dispose()
                     MyFont = New Font(Me.Font, FontStyle.Regular)
                     ' The cell is split into two equal bands. With the 32 pixel default row
                     ' height, the hierarchy caption fills pixels 0 to 16 and the filter caption
@@ -1165,6 +1165,8 @@ Partial Public Class FilterSource
                     Using MyBrush As New SolidBrush(MyStyle.ForeColor)
                         e.Graphics.DrawString(CType(MyObject, PivotFilter).Caption, MyFont, MyBrush, MyRectangle2, MyFormatString)
                     End Using
+                    MyFont.Dispose()
+                    MyFormatString.Dispose()
 
                 Else
 
