@@ -56,14 +56,20 @@ Partial Public Class FormPrintReport
         RBPrint.Enabled = Not ppMain.Busy AndAlso ppMain.Document IsNot Nothing
         RBReflow.Enabled = Not ppMain.Busy AndAlso ppMain.Document IsNot Nothing AndAlso ppMain.CanReflow
 
-        RBOrientation.Enabled = RBOrientation2.Pressed = RBLandscape.Pressed = RBPortrait.Pressed = (Not ppMain.Busy) AndAlso ppMain.PageSettings IsNot Nothing AndAlso ppMain.CanReflow
+        RBOrientation.Enabled = (Not ppMain.Busy) AndAlso ppMain.PageSettings IsNot Nothing AndAlso ppMain.CanReflow
+        RBOrientation2.Enabled = (Not ppMain.Busy) AndAlso ppMain.PageSettings IsNot Nothing AndAlso ppMain.CanReflow
+        RBLandscape.Enabled = (Not ppMain.Busy) AndAlso ppMain.PageSettings IsNot Nothing AndAlso ppMain.CanReflow
+        RBPortrait.Enabled = (Not ppMain.Busy) AndAlso ppMain.PageSettings IsNot Nothing AndAlso ppMain.CanReflow
 
         ' AndAlso skips reading Landscape when PageSettings is Nothing, leaving both orientation
         ' buttons unpressed.
         RBLandscape.Pressed = ppMain.PageSettings IsNot Nothing AndAlso ppMain.PageSettings.Landscape
         RBPortrait.Pressed = ppMain.PageSettings IsNot Nothing AndAlso Not ppMain.PageSettings.Landscape
 
-        RBMultiplePages.Enabled = RBPages1x1.Pressed = RBPages2x1.Pressed = RBPagesCustom.Pressed = (Not ppMain.Busy)
+        RBMultiplePages.Enabled = Not ppMain.Busy
+        RBPages1x1.Enabled = Not ppMain.Busy
+        RBPages2x1.Enabled = Not ppMain.Busy
+        RBPagesCustom.Enabled = Not ppMain.Busy
 
         RBWholePage.Pressed = ppMain.ZoomMode = C1.Win.C1Preview.ZoomModeEnum.WholePage
 
@@ -84,8 +90,10 @@ Partial Public Class FormPrintReport
         RBPages4x2.Pressed = ppMain.Cols = 4 AndAlso ppMain.Rows = 2
         RBPages4x3.Pressed = ppMain.Cols = 4 AndAlso ppMain.Rows = 3
 
-        RBFirstPage.Enabled = RBPrevPage.Pressed = (ppMain.StartPageIdx > 0)
-        RBLastPage.Enabled = RBNextPage.Pressed = (ppMain.StartPageIdx < ppMain.Pages.Count - 1)
+        RBFirstPage.Enabled = (ppMain.StartPageIdx > 0)
+        RBPrevPage.Enabled = (ppMain.StartPageIdx > 0)
+        RBLastPage.Enabled = (ppMain.StartPageIdx < ppMain.Pages.Count - 1)
+        RBNextPage.Enabled = (ppMain.StartPageIdx < ppMain.Pages.Count - 1)
 
         ' StartPageIdx is zero-based, so the first page shows as 1.
         txtPageNumber.Text = (ppMain.StartPageIdx + 1).ToString()
@@ -100,7 +108,10 @@ Partial Public Class FormPrintReport
         RBHand.Pressed = ppMain.MouseMode = C1.Win.C1Preview.MouseModeEnum.Hand
         RBTextHighlight.Pressed = ppMain.MouseMode = C1.Win.C1Preview.MouseModeEnum.SelectText
 
-        RBOnePage.Enabled = RBOnePageContinuous.Pressed = RBTwoPages.Pressed = RBTwoPagesContinuous.Pressed = (Not ppMain.Busy)
+        RBOnePage.Enabled = Not ppMain.Busy
+        RBOnePageContinuous.Enabled = Not ppMain.Busy
+        RBTwoPages.Enabled = Not ppMain.Busy
+        RBTwoPagesContinuous.Enabled = Not ppMain.Busy
 
         ' Each of the four buttons pairs one PageLayout value with the Continuous flag, so at most
         ' one is pressed.
