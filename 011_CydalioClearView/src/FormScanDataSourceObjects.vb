@@ -26,6 +26,7 @@ Public Class FormScanDataSourceObjects
     Private mvarSolution As Solution
     Private mvarFindDataSource As DataSource
     Private mvarCount As Integer
+    Private mvarBoldFont As Font
 
     Dim mvarCaller As IPowerPanel
 #End Region
@@ -249,6 +250,8 @@ Public Class FormScanDataSourceObjects
 
         End If
 
+        Me.CheckNodeSelected(Me.tvLocation.Nodes)
+
         Me.UpdateButtonStatus()
     End Sub
 
@@ -409,7 +412,10 @@ Public Class FormScanDataSourceObjects
                                         Found = CType(myReportPanel.DataSource, DataSource).DataSourceID.Equals(Me.mvarFindDataSource.DataSourceID)
 
                                         If Found Then
-                                            myPanelTreeNode.NodeFont = New Font(Me.tvLocation.Font, FontStyle.Bold)
+                                            If Me.mvarBoldFont Is Nothing Then
+                                                Me.mvarBoldFont = New Font(Me.tvLocation.Font, FontStyle.Bold)
+                                            End If
+                                            myPanelTreeNode.NodeFont = Me.mvarBoldFont
 
                                             myPanelTreeNode.Checked = True
 
@@ -576,6 +582,12 @@ Public Class FormScanDataSourceObjects
             End With
         Catch ex As Exception
         End Try
+    End Sub
+    Private Sub OnFormDisposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        If Me.mvarBoldFont IsNot Nothing Then
+            Me.mvarBoldFont.Dispose()
+            Me.mvarBoldFont = Nothing
+        End If
     End Sub
 #End Region
 
