@@ -86,7 +86,7 @@ Public Class GraphOptionsSource
             End With
 
         Catch ex As Exception
-
+            System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 
     End Sub
@@ -155,7 +155,14 @@ Public Class GraphOptionsSource
             End Select
 
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
+            'show the chart's actual values again without writing them back...
+            mvarFirstPass = True
+            Try
+                InitialiseStyles(mvarPivotGraph)
+            Finally
+                mvarFirstPass = False
+            End Try
         End Try
 
     End Sub
