@@ -202,20 +202,20 @@ Partial Public Class GraphStyleSource2
 				
 				' Nothing is selected, so there is no style to load.
 				If Item Is Nothing Then
-					Exit Sub
+					Exit Try
 				End If
 				
 				' This is an exact type comparison, so a subclass of ComboItemStyle also exits
 				' here.
 				If Item.GetType IsNot GetType(ComboItemStyle) Then
-					Exit Sub
+					Exit Try
 				End If
 				
 				SelectedComboStyle = CType(Item, ComboItemStyle)
 				
 				' The entry carries no style object to load.
 				If SelectedComboStyle.Style Is Nothing Then
-					Exit Sub
+					Exit Try
 				End If
 				
 				' Loads the chosen element's current style into the editing controls.
