@@ -150,9 +150,9 @@ Partial Public Class GraphStyleSource2 : Inherits System.Windows.Forms.UserContr
         ' changes made during that fill are ignored here.
         If Me.mvarFirstPass Then Exit Sub
         If Me.cboSelectedArea.Items.Count <= 0 Then Exit Sub
-        ' Index 0 is skipped along with no selection (-1), so choosing the first entry never
-        ' reloads the controls from its style.
-        If Me.cboSelectedArea.SelectedIndex <= 0 Then Exit Sub
+        ' No selection (-1) is skipped; every selected entry, the first included, reloads the
+        ' controls from its style.
+        If Me.cboSelectedArea.SelectedIndex < 0 Then Exit Sub
 
         MyValue = Me.cboSelectedArea.SelectedItem
         If MyValue Is Nothing Then
