@@ -318,10 +318,12 @@ Partial Public Class IconSetsSource
 
         Catch ex As Exception
 
+            System.Diagnostics.Trace.TraceError(ex.ToString())
+
         End Try
 
         ' Kept outside the Try so the BeginUpdate above is always matched, even when the Catch
-        ' swallows an exception and leaves the grid partly filled.
+        ' handles an exception and leaves the grid partly filled.
         Call Me.EndUpdate()
 
     End Sub
