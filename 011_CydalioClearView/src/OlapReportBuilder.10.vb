@@ -230,6 +230,7 @@ Partial Public Class OlapReportBuilder
                     mvarHistoryOn = True
                 End If
             Catch ex As Exception
+                mvarHistoryOn = True
             End Try
         End If
     End Sub
@@ -251,6 +252,7 @@ Partial Public Class OlapReportBuilder
                     mvarHistoryOn = True
                 End If
             Catch ex As Exception
+                mvarHistoryOn = True
             End Try
         End If
     End Sub
