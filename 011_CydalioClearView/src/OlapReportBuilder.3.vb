@@ -47,7 +47,7 @@ Partial Public Class OlapReportBuilder
         Me.KeyPreview = True
 
         mvarDataSource = MyDataSource
-        mvarCube = mvarDataSource.Connection
+        mvarCube = mvarDataSource.Cube
         ' The parser builder is created from the cube, so it must follow the cube assignment.
         mvarParserBuilder = New Cydalio.OlapParser.ParserBuilder(mvarCube)
 
