@@ -12,7 +12,8 @@ Partial Class OlapReportBuilder
 
     ''' <summary>
     ''' Loads a pivot table into the designer once. Nothing happens if the table or its layout is
-    ''' Nothing. Any exception stops the remaining steps without being reported.
+    ''' Nothing. Any exception stops the remaining steps, clears PivotSettings so the load can
+    ''' be run again, and is passed on to the caller.
     ''' </summary>
     Friend Sub InitialisePivotTable(ByRef MyPivotTable As PivotTable)
 
@@ -21,8 +22,8 @@ Partial Class OlapReportBuilder
         If MyPivotTable.Layout Is Nothing Then Exit Sub
 
         Try
-            ' PivotSettings is set before anything else, so the guard above stops a second run
-            ' even if a later step throws.
+            ' PivotSettings is set before anything else, so the guard above stops a second run;
+            ' it is cleared again if a later step throws.
             PivotSettings = MyPivotTable.Settings
             ApplyPivotDefaults(PivotSettings)
             ApplyPivotSettings(PivotSettings, DataSource)
@@ -93,6 +94,8 @@ Partial Class OlapReportBuilder
                 End If
             End If
         Catch ex As Exception
+            PivotSettings = Nothing
+            Throw
         End Try
     End Sub
 
