@@ -21,10 +21,11 @@ Partial Public Class OlapReportBuilder
         Try
             Dim assemblyObj As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
             ' A missing resource returns Nothing, which leaves the default icon in place.
-            Dim stream As IO.Stream = assemblyObj.GetManifestResourceStream("PowerPanels24.ico")
-            If Not stream Is Nothing Then
-                Me.Icon = New System.Drawing.Icon(stream)
-            End If
+            Using stream As IO.Stream = assemblyObj.GetManifestResourceStream("PowerPanels24.ico")
+                If Not stream Is Nothing Then
+                    Me.Icon = New System.Drawing.Icon(stream)
+                End If
+            End Using
         Catch ex As System.Exception
         End Try
 
