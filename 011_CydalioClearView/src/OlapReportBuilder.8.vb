@@ -187,10 +187,12 @@ Partial Public Class OlapReportBuilder
                xSheets.Add(xSheet)
 
                ' Owner must implement IExecuteDocuments; otherwise the cast throws and the
-               ' Catch leaves the report unexecuted.
+               ' Catch shows the error, leaving the report unexecuted.
                CType(Me.Owner, IExecuteDocuments).Execute(xSheets, True)
 
             Catch ex As Exception
+
+               MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End Try
 
