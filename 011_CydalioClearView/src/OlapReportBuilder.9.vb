@@ -307,6 +307,7 @@ Partial Public Class OlapReportBuilder
             Me.OlapReport.ReportPanelID = mvarReportPanel.ID
 
         Catch oException As Exception
+            MessageBox.Show(Me, oException.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
