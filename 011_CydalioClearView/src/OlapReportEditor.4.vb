@@ -112,7 +112,7 @@ Partial Public Class OlapReportEditor
 
             ' This block runs only when the table is first built, because later calls return at
             ' the cached table above. A non-empty style list replaces the table's default styles.
-            If Not mvarPivotStyles Is Nothing Then
+            If RootPivotTable IsNot Nothing AndAlso Not mvarPivotStyles Is Nothing Then
                 If mvarPivotStyles.Count > 0 Then
                     RootPivotTable.Styles.Clear()
                     For Each mvarPivotStyle As PivotStyle In mvarPivotStyles
