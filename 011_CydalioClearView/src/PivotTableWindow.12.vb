@@ -62,14 +62,15 @@ Partial Public Class PivotTableWindow
                     If pt IsNot Nothing Then
                         If pt.Measures IsNot Nothing Then
                             ' Removal and refresh run only while the pivot has at least one
-                            ' measure. With an empty list only the warning shows.
+                            ' measure. When it is the last measure the warning shows first.
                             If pt.Measures.Count > 0 Then
+                                If pt.Measures.Count = 1 Then
+                                    If Not SimpleMessageBox.MessageBoxError("You will not be able to preview Power Panels if you remove all your Measures.", "Power Panels", MessageBoxButtons.OKCancel) Then
+                                        Exit Sub
+                                    End If
+                                End If
                                 pt.Update(PivotTableOperations.RemoveMeasure, PM)
                                 RefreshRibbon()
-                            Else
-                                If Not SimpleMessageBox.MessageBoxError("You will not be able to preview Power Panels if you remove all your Measures.", "Power Panels", MessageBoxButtons.OKCancel) Then
-                                    Exit Sub
-                                End If
                             End If
                         End If
                     End If
