@@ -136,6 +136,7 @@ Partial Public Class PivotTableWindow
             ' An unchanged criterion means the pivot already shows this statistic, so the
             ' refresh is skipped.
             If objPivot.DistributionCriterium = mvarSetting Then Exit Sub
+            objPivot.DistributionCriterium = mvarSetting
             RefreshData()
             UpdateUI()
         End If
@@ -166,6 +167,7 @@ Partial Public Class PivotTableWindow
         ' Equals compares the full Color value, so a picker colour that matches the pivot's
         ' current colour never triggers a refresh.
         If objColor.Equals(RCPReferenceColor.Color) Then Exit Sub
+        objPivot.DistributionColor = RCPReferenceColor.Color
 
         RefreshData()
         UpdateUI()
