@@ -72,9 +72,10 @@ Partial Public Class PivotTableWindow
 		RibbonGroupShowHide.Items.Add(MenuPivotShowHideRows)
 		RibbonGroupShowHide.Items.Add(MenuPivotShowHideColumns)
 
-		RibbonGroupReportType.Items.Add(MenuPivotDisplaySimple)
-		RibbonGroupReportType.Items.Add(MenuPivotDisplayPivot)
-		RibbonGroupReportType.Items.Add(MenuPivotDisplayTable)
+		RTGReportType.Items.Add(MenuPivotDisplaySimple)
+		RTGReportType.Items.Add(MenuPivotDisplayPivot)
+		RTGReportType.Items.Add(MenuPivotDisplayTable)
+		RibbonGroupReportType.Items.Add(RTGReportType)
 
 		RTGReportType.Name = "RTGReportType"
 
@@ -157,9 +158,10 @@ Partial Public Class PivotTableWindow
 			If MyPivotTable IsNot Nothing Then
 				Using Form_TableOptions As New Cydalio.Win.OLAP.Source.FormTableOptions(MyPivotTable, AppRepository(Me))
 					Form_TableOptions.InitialiseOptions()
-					Form_TableOptions.ShowDialog(Me)
-					' ApplyOptions runs whatever the dialog result is.
-					Form_TableOptions.ApplyOptions()
+					' ApplyOptions runs only when the dialog is confirmed.
+					If Form_TableOptions.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+						Form_TableOptions.ApplyOptions()
+					End If
 					Form_TableOptions.Close()
 				End Using
 			End If
