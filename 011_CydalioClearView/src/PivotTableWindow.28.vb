@@ -95,7 +95,6 @@ Partial Public Class PivotTableWindow
             RTBSegViewSelectedH = New C1.Win.C1Ribbon.RibbonToggleButton()
             RTBSegViewSelectedI = New C1.Win.C1Ribbon.RibbonToggleButton()
             RTBSegViewSelectedJ = New C1.Win.C1Ribbon.RibbonToggleButton()
-            RTSegViewSelected.Items.Add(RLSegViewSegments)
             RLSegViewSegments.Name = "RLSegmentation3Segments"
             RLSegViewSegments.Text = ""
             RTBSegViewSelectedA.Name = "RTBSegmentation3AnalyzeA'"

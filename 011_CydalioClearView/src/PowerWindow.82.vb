@@ -137,7 +137,6 @@ Partial Public Class PowerWindow
             RTBSegViewSelectedI = New C1.Win.C1Ribbon.RibbonToggleButton()
             RTBSegViewSelectedJ = New C1.Win.C1Ribbon.RibbonToggleButton()
 
-            RTSegViewSelected.Items.Add(RLSegViewSegments)
             RLSegViewSegments.Name = "RLSegmentation3Segments"
             RLSegViewSegments.Text = "Segments"
 

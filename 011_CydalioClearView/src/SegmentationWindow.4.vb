@@ -125,7 +125,6 @@ Partial Public Class SegmentationWindow
                 .RTBSegViewSelectedI = New C1.Win.C1Ribbon.RibbonToggleButton()
                 .RTBSegViewSelectedJ = New C1.Win.C1Ribbon.RibbonToggleButton()
 
-                .RTSegViewSelected.Items.Add(.RLSegViewSegments)
                 .RLSegViewSegments.Name = "RLSegmentation3Segments"
                 .RLSegViewSegments.Text = My.Resources.SegViewSegments
 
