@@ -77,9 +77,8 @@ Partial Public Class PivotTableWindow
                     RTBSegViewSelectedI.Enabled = False
                     RTBSegViewSelectedJ.Enabled = False
 
-                    ' If Simulation is Nothing, the exception is swallowed below, and the host
-                    ' refresh and the result views are skipped.
-                    Select Case MySegmentation.Simulation.Type
+                    ' If Simulation is Nothing, it is treated as None, so only A to C stay on.
+                    Select Case If(MySegmentation.Simulation Is Nothing, SimulationeEnum.None, MySegmentation.Simulation.Type)
 
                         Case SimulationeEnum.None
 
@@ -160,7 +159,7 @@ Partial Public Class PivotTableWindow
             End If
 
         Catch asException As Exception
-
+            System.Diagnostics.Trace.TraceError(asException.ToString())
         End Try
 
         ' Because every exception is caught above, this line always runs, so the flag is True
