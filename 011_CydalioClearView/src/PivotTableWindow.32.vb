@@ -112,22 +112,22 @@ Partial Public Class PivotTableWindow
         ' the toggle resync below runs.
         If Not (MyStatus = Segmentation.SegmentationType) Then
             ' The new type is stored before the pivot table checks, so it stays set even when
-            ' one of those checks exits early.
+            ' one of those checks skips the rerun.
             Segmentation.SegmentationType = MyStatus
 
             Acquire = True
             If (Not Me.MyPivotTable Is Nothing) = Acquire Then
                 PivotTable = Me.MyPivotTable
                 If PivotTable Is Nothing Then
-                    Exit Sub
+                    GoTo SyncToggles
                 End If
                 If PivotTable.Measures Is Nothing Then
-                    Exit Sub
+                    GoTo SyncToggles
                 End If
-                ' A pivot table with no measures exits here without running the segmentation
-                ' or refreshing the views.
+                ' A pivot table with no measures goes straight to the toggle resync without
+                ' running the segmentation or refreshing the views.
                 If Not (PivotTable.Measures.Count > 0) Then
-                    Exit Sub
+                    GoTo SyncToggles
                 End If
 
                 PivotTable.RunSegmentation(Cydalio.Win.OLAP.PivotTableOperations.PivotTableRunSegmentationSegmentationType, Segmentation)
@@ -252,6 +252,7 @@ Partial Public Class PivotTableWindow
             End If
         End If
 
+SyncToggles:
         ' Sets each toggle from the stored type, so exactly one matches it. This also
         ' re-presses a toggle that was clicked while already active.
         Me.RTBSegTypeSimple.Pressed = (Segmentation.SegmentationType = Cydalio.Common.Analysis.SegmentationEnum.Simple_)
