@@ -262,9 +262,9 @@ Partial Public Class PivotTableWindow
             If Not Me.RMPivotStyles.Tag Is Nothing Then
                 MyCellStyle = CType(PivotGridModule.GetCellStyle(MyPivotTable, CType(Me.RMPivotStyles.Tag, PivotTableStyles)), CellStyle)
                 If Not MyCellStyle Is Nothing Then
-                    ' The border is read only when a cell style was found. Otherwise CurrentStyle
+                    ' The style name is read only when a cell style was found. Otherwise CurrentStyle
                     ' stays empty and the text stays "(none)".
-                    CurrentStyle = CStr(PivotGridModule.GetBorder(MyPivotTable, CType(Me.RMPivotStyles.Tag, PivotTableStyles)))
+                    CurrentStyle = MyCellStyle.Name
                 End If
             End If
 
@@ -274,7 +274,7 @@ Partial Public Class PivotTableWindow
                 Me.RMPivotStyles.Tag = PivotTableStyles.ROW
                 MyCellStyle = CType(PivotGridModule.GetCellStyle(MyPivotTable, CType(Me.RMPivotStyles.Tag, PivotTableStyles)), CellStyle)
                 If Not MyCellStyle Is Nothing Then
-                    CurrentStyle = CStr(PivotGridModule.GetBorder(MyPivotTable, CType(Me.RMPivotStyles.Tag, PivotTableStyles)))
+                    CurrentStyle = MyCellStyle.Name
                 End If
             End If
 
