@@ -106,8 +106,8 @@ Partial Public Class PivotTableWindow
             If MyCellStyle Is Nothing Then Exit Sub
 
             ' A size that is not a whole number throws before the style is touched. The new font
-            ' is regular, whatever the bold, italic and underline buttons show.
-            Dim AnyFont As System.Drawing.Font = New Font(Me.rtbStyleFontFamilyName.Text, CInt(Me.rtbStyleFontSize.Text), System.Drawing.GraphicsUnit.Point)
+            ' keeps the current bold, italic and underline.
+            Dim AnyFont As System.Drawing.Font = New Font(Me.rtbStyleFontFamilyName.Text, CInt(Me.rtbStyleFontSize.Text), MyCellStyle.Font.Style, System.Drawing.GraphicsUnit.Point)
             MyCellStyle.Font = AnyFont
 
             Call ApplyStyleChange(MyCellStyle)
@@ -127,18 +127,13 @@ Partial Public Class PivotTableWindow
 
             Dim AnyFont As System.Drawing.Font
 
-            ' Only the first checked button counts, in the order bold, italic, underline. With
-            ' bold and italic both checked, the font is bold only.
-            Select Case True
-                Case Me.rtbFontBold.Checked
-                    AnyFont = New Font(MyCellStyle.Font, FontStyle.Bold)
-                Case Me.rtbFontItalic.Checked
-                    AnyFont = New Font(MyCellStyle.Font, FontStyle.Italic)
-                Case Me.rtbFontUnderline.Checked
-                    AnyFont = New Font(MyCellStyle.Font, FontStyle.Underline)
-                Case Else
-                    AnyFont = New Font(MyCellStyle.Font, FontStyle.Regular)
-            End Select
+            ' Every checked button among bold, italic and underline is combined into the font
+            ' style. With none checked, the font is regular.
+            Dim AnyStyle As FontStyle = FontStyle.Regular
+            If Me.rtbFontBold.Checked Then AnyStyle = AnyStyle Or FontStyle.Bold
+            If Me.rtbFontItalic.Checked Then AnyStyle = AnyStyle Or FontStyle.Italic
+            If Me.rtbFontUnderline.Checked Then AnyStyle = AnyStyle Or FontStyle.Underline
+            AnyFont = New Font(MyCellStyle.Font, AnyStyle)
 
             MyCellStyle.Font = AnyFont
 

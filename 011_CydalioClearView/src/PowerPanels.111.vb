@@ -86,9 +86,9 @@ Partial Public Class PowerPanels
             If MyStyle Is Nothing Then Return
 
             ' CSng throws on a blank or non-numeric size. The catch then leaves the style's
-            ' font unchanged.
+            ' font unchanged. Bold, italic and underline are kept.
             MyFont = New System.Drawing.Font(RCBFontNames.Text,
-                CSng(RCBFontSize.Text), GraphicsUnit.Point)
+                CSng(RCBFontSize.Text), MyStyle.Font.Style, GraphicsUnit.Point)
             MyStyle.Font = MyFont
             ' The changed style is assigned back to the table's Style.
             OnPivotTableStyleChanged(MyStyle)

@@ -43,8 +43,9 @@ Partial Public Class PowerWindow
             End If
 
             ' CSng throws on size text that is not a number, and the catch below swallows it,
-            ' leaving the style unchanged. The size is taken in points.
-            Dim myfnt As Font = New Font(RCBFontNames.Text, CSng(RCBFontSize.Text), GraphicsUnit.Point)
+            ' leaving the style unchanged. The size is taken in points; bold, italic and underline
+            ' are kept.
+            Dim myfnt As Font = New Font(RCBFontNames.Text, CSng(RCBFontSize.Text), ts.Font.Style, GraphicsUnit.Point)
             ts.Font = myfnt
             OnPivotTableStyleChanged(ts)
         Catch ex As Exception
