@@ -81,6 +81,7 @@ Partial Public Class PivotTableWindow
             Try
 
                 Dim SelectedStyle As C1.Win.C1FlexGrid.CellStyle = Me.GetSelectedStyle
+                If SelectedStyle Is Nothing Then Exit Sub
 
                 'Change Alignment
                 Select Case True
