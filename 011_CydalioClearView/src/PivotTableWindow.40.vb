@@ -92,7 +92,7 @@ Partial Public Class PivotTableWindow
 
                         mReportGroupType = mReportSheetType.ReportGroupTypes(0)
 
-                        If mReportGroupType.ReportPanelTypes.Count >= 0 Then
+                        If mReportGroupType.ReportPanelTypes.Count > 0 Then
 
                             mReportPanelType = mReportGroupType.ReportPanelTypes(0)
 
@@ -132,6 +132,8 @@ Partial Public Class PivotTableWindow
             End If
 
         Catch myException As System.Exception
+
+            System.Windows.Forms.MessageBox.Show(myException.Message, "Save", Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         End Try
 
