@@ -220,6 +220,7 @@ Partial Public Class PivotTableWindow
                 End If
 
             Catch ex As Exception
+                Application.OnException(ex)
             End Try
         End Set
     End Property
