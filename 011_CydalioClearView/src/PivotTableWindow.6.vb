@@ -46,11 +46,13 @@ Partial Public Class PivotTableWindow
 
             End If
 
-            ' All three toggles are cleared before the command runs, so at most one ends up
-            ' checked once they are read back from the measure.
-            RBIconSetsNone.Checked = False
-            RBIconSetsSeries.Checked = False
-            RBIconSetsSet.Checked = False
+            ' Unless the view is opened, all three toggles are cleared before the command runs, so
+            ' at most one ends up checked once they are read back from the measure.
+            If MySender IsNot RBIconSetsView Then
+                RBIconSetsNone.Checked = False
+                RBIconSetsSeries.Checked = False
+                RBIconSetsSet.Checked = False
+            End If
 
             Select Case True
                 Case MySender Is RBIconSetsNone
