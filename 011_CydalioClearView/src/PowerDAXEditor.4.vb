@@ -167,7 +167,7 @@ Partial Public Class PowerDAXEditor
         If rbn.Tag Is Nothing Then Exit Sub
 
         ' The "All" button is recognised only by its Tag being exactly a MeasureGroups collection.
-        ' Choosing it assigns no group and only re-runs the analysis below.
+        ' Choosing it clears the group on each view and then re-runs the analysis below.
         bAll = rbn.Tag.GetType Is GetType(Cydalio.Connectors.Olap.MeasureGroups)
 
         If bAll = False Then
@@ -186,6 +186,15 @@ Partial Public Class PowerDAXEditor
             End Try
 
             rbnTableBar_Measure.SelectedItem = rbn
+
+        Else
+
+            Try
+                Me.PivotFieldList1.MeasureGroup = Nothing
+                AxisView1.MeasureGroup = Nothing
+                AxisView2.MeasureGroup = Nothing
+            Catch ex As Exception
+            End Try
 
         End If
 
