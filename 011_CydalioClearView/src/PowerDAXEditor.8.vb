@@ -30,9 +30,9 @@ Partial Public Class PowerDAXEditor
                 rtfDAXEdit.Document.Replace(iStart, iLength, MyReplaceWith)
                 SetStatusBarMenus()
 
-                ' The next search starts at the selection's start plus its length before the
+                ' The next search starts at the selection's start plus the length of the
                 ' replacement.
-                Return FindText(MyRegex, iLength + iStart)
+                Return FindText(MyRegex, iStart + MyReplaceWith.Length)
             End If
 
             ' The match runs on the text from MyStartPos onward, so MyMatch.Index is relative and
@@ -45,12 +45,12 @@ Partial Public Class PowerDAXEditor
                 Return 0
             End If
 
-            ' With MyStartPos 20 and a 4-character match at index 5, the replacement starts at 25
-            ' and 29 is returned.
+            ' With MyStartPos 20 and a match at index 5, the replacement starts at 25 and 25 plus
+            ' the replacement's length is returned.
             rtfDAXEdit.Document.Replace(MyMatch.Index + MyStartPos, MyMatch.Length, MyReplaceWith)
             SetStatusBarMenus()
 
-            Return MyMatch.Index + MyMatch.Length + MyStartPos
+            Return MyMatch.Index + MyReplaceWith.Length + MyStartPos
 
         Catch ex As Exception
 
@@ -196,17 +196,13 @@ Partial Public Class PowerDAXEditor
                 Case MySender Is panelFind
                     strFind = cboSearchFor.Text
 
-                    ' The \b anchors are added before escaping, and only brackets and parentheses
-                    ' are escaped; other regex characters in the search text keep their regex
-                    ' meaning.
+                    ' The search text is escaped before the \b anchors are added, so regex
+                    ' characters in it match literally.
+                    strFind = Regex.Escape(strFind)
+
                     If cboWholeWord.Checked Then
                         strFind = "\b" & strFind & "\b"
                     End If
-
-                    strFind = strFind.Replace("[", "\[")
-                    strFind = strFind.Replace("(", "\(")
-                    strFind = strFind.Replace("]", "\]")
-                    strFind = strFind.Replace(")", "\)")
 
                     If cboMatchCase.Checked Then
                         myFindRegEx = New Regex(strFind)
@@ -217,16 +213,11 @@ Partial Public Class PowerDAXEditor
                     marLastPos = FindText(myFindRegEx, marLastPos)
 
                 Case MySender Is panelReplace
-                    strReplace = cboSearchFor.Text
+                    strReplace = Regex.Escape(cboSearchFor.Text)
 
                     If cboWholeWord.Checked Then
                         strReplace = "\b" & strReplace & "\b"
                     End If
-
-                    strReplace = strReplace.Replace("[", "\[")
-                    strReplace = strReplace.Replace("(", "\(")
-                    strReplace = strReplace.Replace("]", "\]")
-                    strReplace = strReplace.Replace(")", "\)")
 
                     If cboMatchCase.Checked Then
                         myReplaceRegEx = New Regex(strReplace)
@@ -237,16 +228,11 @@ Partial Public Class PowerDAXEditor
                     marLastPos = ReplaceText(myReplaceRegEx, marLastPos, cboReplaceWith.Text)
 
                 Case MySender Is panelReplaceAll
-                    strReplaceAll = cboSearchFor.Text
+                    strReplaceAll = Regex.Escape(cboSearchFor.Text)
 
                     If cboWholeWord.Checked Then
                         strReplaceAll = "\b" & strReplaceAll & "\b"
                     End If
-
-                    strReplaceAll = strReplaceAll.Replace("[", "\[")
-                    strReplaceAll = strReplaceAll.Replace("(", "\(")
-                    strReplaceAll = strReplaceAll.Replace("]", "\]")
-                    strReplaceAll = strReplaceAll.Replace(")", "\)")
 
                     If cboMatchCase.Checked Then
                         myAllRegEx = New Regex(strReplaceAll)
