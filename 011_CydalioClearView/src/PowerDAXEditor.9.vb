@@ -22,7 +22,7 @@ Partial Public Class PowerDAXEditor
             '// ************************************************************************************************************
             '// Make sure that the line number is in between the range
             '// ************************************************************************************************************
-            If LineNumber < 0 Then
+            If LineNumber < 1 Then
                 IsValid = False
             Else
                 ' The upper bound is inclusive because the box counts from 1. With 10 lines, 10 is
