@@ -94,6 +94,7 @@ Partial Public Class PowerMDXDesigner
             End If
 
         Catch ex As Exception
+            mvarHistoryOn = True
         End Try
     End Sub
 
