@@ -117,6 +117,7 @@ Partial Public Class PowerMDXDesigner
             End If
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
