@@ -119,7 +119,7 @@ Partial Public Class PowerMDXEditor
             Me.butAVRangeB.Text = PowerPanels.LanguageConstants.btnInputRangeKey
             Me.butAVReportTemplate.Text = PowerPanels.LanguageConstants.btnReportTemplateKey
             Me.butAVTemplate.Text = PowerPanels.LanguageConstants.btnTemplateKey
-            Me.butAVReportTemplate.Text = PowerPanels.LanguageConstants.btnXLTemplateKey
+            Me.butAVXLTemplate.Text = PowerPanels.LanguageConstants.btnXLTemplateKey
             Me.butAVDisplayLabel.Text = PowerPanels.LanguageConstants.btnDisplayTextKey
 
         Catch ex As System.Exception
