@@ -37,7 +37,7 @@ Partial Public Class PowerMDXEditor
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
                     ' Only the first item of the panel carries the executing flag.
-                    If myPanel.Items.Count > 0 And Not myPanel.Items(0).IsExecuting Then
+                    If myPanel.Items.Count > 0 AndAlso Not myPanel.Items(0).IsExecuting Then
                         myPanel.Items(0).IsExecuting = True
                     End If
                 End If
@@ -46,7 +46,7 @@ Partial Public Class PowerMDXEditor
             Case PivotTableEvents.ExecutionCompleted, PivotTableEvents.ExecutionError, PivotTableEvents.ViewStateFailed, PivotTableEvents.ExecutionCancelled
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim myPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If myPanel.Items.Count > 0 And myPanel.Items(0).IsExecuting Then
+                    If myPanel.Items.Count > 0 AndAlso myPanel.Items(0).IsExecuting Then
                         myPanel.Items(0).IsExecuting = False
                     End If
                 End If
@@ -57,7 +57,7 @@ Partial Public Class PowerMDXEditor
                     If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             Dim myErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                            myErrorPanel.Items(0).ErrorData = MyData
+                            If myErrorPanel.Items.Count > 0 Then myErrorPanel.Items(0).ErrorData = MyData
                             If myErrorPanel.Items.Count > 0 AndAlso Not myErrorPanel.Items(0).HasError Then
                                 myErrorPanel.Items(0).HasError = True
                             End If

@@ -104,7 +104,7 @@ Partial Public Class PowerSegmentation
                 DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
                 If DataAvailable Then
                     MySP = CType(MySender.Parent, SmartPanel)
-                    DataAvailable = (MySP.Items.Count > 0 And Not MySP.Items(0).Selected)
+                    DataAvailable = (MySP.Items.Count > 0 AndAlso Not MySP.Items(0).Selected)
                     If DataAvailable Then
                         MySP.Items(0).Selected = True
                     End If
@@ -116,7 +116,7 @@ Partial Public Class PowerSegmentation
                 DataAvailable = Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel)
                 If DataAvailable Then
                     MySP2 = CType(MySender.Parent, SmartPanel)
-                    DataAvailable = (MySP2.Items.Count > 0 And MySP2.Items(0).Selected)
+                    DataAvailable = (MySP2.Items.Count > 0 AndAlso MySP2.Items(0).Selected)
                     If DataAvailable Then
                         MySP2.Items(0).Selected = False
                     End If
