@@ -31,9 +31,9 @@ Partial Public Class PowerPanels
         Me.RTBSparklineBottom.Text = My.Resources.SparklineBottom
 
         Me.RTBSparklineLeft.Name = "RTBSparklineLeft"
-        Me.RTBSparklineRight.Name = "RTBSparklineLeft"
-        Me.RTBSparklineTop.Name = "RTBSparklineLeft"
-        Me.RTBSparklineBottom.Name = "RTBSparklineLeft"
+        Me.RTBSparklineRight.Name = "RTBSparklineRight"
+        Me.RTBSparklineTop.Name = "RTBSparklineTop"
+        Me.RTBSparklineBottom.Name = "RTBSparklineBottom"
         Me.RCBSparklineSeries.Name = "RCBSparklineSeries"
         ' DropDownList limits the series combo to its own entries, with no typed text. No
         ' entries are added here, so the combo starts empty.
