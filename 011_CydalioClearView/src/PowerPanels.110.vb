@@ -132,7 +132,7 @@ Partial Public Class PowerPanels
             RBStlyeRankRelative.Text = "Relative"
             RBStlyeRankMin.Name = "RBStlyeRankMin"
             RBStlyeRankMin.Text = My.Resources.PivotStyleRankMin
-            RBStlyeRankMax.Name = "RLSelectedStyleRank"
+            RBStlyeRankMax.Name = "RBStlyeRankMax"
             RBStlyeRankMax.Text = My.Resources.PivotStyleRankMax
             RBStlyeRankOut.Name = "RBStlyeRankOut"
             RBStlyeRankOut.Text = "Outside"

@@ -104,7 +104,7 @@ Partial Public Class PowerWindow
             Me.RBStlyeRankRelative.Text = "Relative"
             Me.RBStlyeRankMin.Name = "RBStlyeRankMin"
             Me.RBStlyeRankMin.Text = ""
-            Me.RBStlyeRankMax.Name = "RLSelectedStyleRank"
+            Me.RBStlyeRankMax.Name = "RBStlyeRankMax"
             Me.RBStlyeRankMax.Text = ""
             Me.RBStlyeRankOut.Name = "RBStlyeRankOut"
             Me.RBStlyeRankOut.Text = "Outside"
