@@ -86,10 +86,9 @@ Partial Public Class PowerPanels
                         TotalValue = TotalValue + Value
                     Next
 
-                    ' When the values sum to exactly zero the labels keep their bare captions, so
-                    ' a zero total shows no average, count or sum. Example: a 2x3 array holding 1
-                    ' to 6 gives count 6, sum 21.0000 and average 3.5000.
-                    If TotalValue <> 0 Then
+                    ' A zero total still shows its average, count and sum. Example: a 2x3 array
+                    ' holding 1 to 6 gives count 6, sum 21.0000 and average 3.5000.
+                    If MyArray.Length > 0 Then
                         ' Length counts every element across both dimensions, so this average is
                         ' the sum over all cells.
                         RLAverage.Text = UniversalMessages.msgAverage & ": " & FormatNumber(TotalValue / MyArray.Length, 4, TriState.True, TriState.False, TriState.True)
