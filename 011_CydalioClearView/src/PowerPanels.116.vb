@@ -296,6 +296,8 @@ Partial Public Class PowerPanels
 
         ' The splash stays up until the pages and dashboard buttons are ready.
         mSplashScreen.Close()
+        mBitmap.Dispose()
+        mStream.Dispose()
 
         Me.Cursor = Cursors.Default
 
