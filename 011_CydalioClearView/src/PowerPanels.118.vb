@@ -27,6 +27,7 @@ Partial Public Class PowerPanels
            Using icoRAM As New System.Drawing.Icon(s)
                AddIcon(icoRAM, Me.ImageList24)
            End Using
+           s.Dispose()
            ' Index 0 holds the application menu icon only because it is added first after the
            ' clear.
            Me.RAM.LargeImage = Me.ImageList24.Images(0)
@@ -35,8 +36,10 @@ Partial Public Class PowerPanels
                AddIcon(ico, Me.ImageList24)
                Me.Icon = ico
            End Using
+           s.Dispose()
            s = _parentAssembly.GetManifestResourceStream("PowerPanels24.ico")
            Dim ico24 As New System.Drawing.Icon(s)
+           s.Dispose()
            If ico24 IsNot Nothing Then
                Me.Icon = ico24
            End If
