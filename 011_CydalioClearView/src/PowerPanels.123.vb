@@ -124,8 +124,8 @@ Partial Public Class PowerPanels
         Return False
     End Function
     Private Function IsSaveAsEnabled() As Boolean
-        ' Save As follows the same rule, so it is unavailable once the document is saved.
-        Return Me.IsSaveEnabled
+        ' Save As is available whenever there is an active document, saved or not.
+        Return Not Me.CurrentDocument Is Nothing
     End Function
 #Region "Subs & Functions"
     Public Sub InitialiseExplorers() Implements IPowerPanel.InitialiseExplorers
