@@ -122,9 +122,13 @@ Partial Public Class PowerPanels
                     Dim RCB As New C1.Win.C1Ribbon.RibbonComboBox
                     RCB.Items.Add(New CVRibbonButton("TRUE"))
                     RCB.Items.Add(New CVRibbonButton("FALSE"))
-                    RCB.SelectedIndex = 0
+                    If UCase(Trim(RTB.Text)) = "FALSE" Then
+                        RCB.SelectedIndex = 1
+                    Else
+                        RCB.SelectedIndex = 0
+                    End If
                     RCB.Tag = MyParameter
-                    ' Attached after SelectedIndex is set to TRUE, so the starting value does not
+                    ' Attached after SelectedIndex is set to the starting value, so it does not
                     ' raise a change event.
                     AddHandler RCB.SelectedIndexChanged, AddressOf Me.OnRCBParameterChanged
 
