@@ -113,6 +113,7 @@ Partial Public Class PowerPanels
                 End If
             End Using
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
