@@ -261,7 +261,7 @@ Partial Public Class PowerPanels
         Return
       End If
 
-      ' If an exception occurs before the reset below, the flag stays True.
+      ' If an exception occurs before the reset below, the Catch resets the flag.
       IsDocumentChanged = True
 
       Dim SheetTypes As New ReportSheetTypes()
@@ -286,7 +286,8 @@ Partial Public Class PowerPanels
       ' Called after the tab is added and selected.
       myDockDocument.Select()
     Catch ex As Exception
-      ' Continue ..
+      IsDocumentChanged = False
+      System.Windows.Forms.MessageBox.Show(ex.Message, "Browse KPIs", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
     End Try
   End Sub
 
