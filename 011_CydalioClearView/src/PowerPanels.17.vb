@@ -38,10 +38,11 @@ Partial Public Class PowerPanels
     If NoDistribution Then Exit Sub
 
     If RSBDistributionSelected.Tag.GetType() IsNot GetType(PivotMeasure) Then Exit Sub
+    If MyDistributionAnalysis Is Nothing Then Exit Sub
 
-    ' The flag is raised for the whole update and lowered after the Try block. Because the Catch
-    ' swallows every exception, it is cleared even when an update step throws, and any controls
-    ' not yet reached keep their earlier state.
+    ' The flag is raised for the whole update and lowered after the Try block. The Catch shows the
+    ' error, so the flag is also cleared when an update step throws, and any controls not yet
+    ' reached keep their earlier state.
     mvarFirstPass = True
 
     Try
@@ -130,6 +131,7 @@ Partial Public Class PowerPanels
         Me.RBDistributionExplorer.Enabled = (MyDistributionAnalysis.DistributionGraphs.Count > 0)
       End If
     Catch ex As Exception
+      System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
     End Try
 
     mvarFirstPass = False
