@@ -80,7 +80,10 @@ Partial Public Class PowerPanels
             lvarTabIsNothing = (lvarPivotGraph Is Nothing)
 
             ' No current chart, so the controls stay disabled as set above.
-            If lvarTabIsNothing Then Exit Sub
+            If lvarTabIsNothing Then
+                mvarFiregraph = False
+                Exit Sub
+            End If
 
             Me.numGraphVisualEffectsBorderWidth.Enabled = True
             Me.numGraphVisualEffectsBorderBrightness.Enabled = True
