@@ -39,6 +39,7 @@ Partial Public Class PowerPanels
         Dim multiReport As CVMultiReport
         Dim pivotTable As Cydalio.Win.OLAP.PivotTable
 
+        Me.ContextMenuStrip.Items.Clear()
         Me.CreatePanelHeaderMenus()
         ' As New Window and Insert, each header's menu gets items of its own: Mono keeps drawing an
         ' item moved to another menu in the menu it was first shown in.
