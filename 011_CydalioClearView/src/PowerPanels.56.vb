@@ -119,6 +119,7 @@ Partial Public Class PowerPanels
 						MyWebUri = New System.Uri(MyWebURL)
 						MyWebSheet.WebPageURL = MyWebUri
 					Catch MyErr As System.Exception
+						System.Windows.Forms.MessageBox.Show(Me, MyErr.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning)
 					End Try
 				End If
 			Case MySender Is MenuInsertRSReport
