@@ -94,7 +94,7 @@ Partial Public Class PowerPanels
 			dr = New DockMultiReport(Me, myReportSheetTypes)
 			' Tab captions are capped at 35 characters plus "...". For example, a 50-character
 			' name shows as its first 35 characters followed by "...", 38 in all.
-			If MyReport.Name.Length > 35 Then
+			If MyReport.Name IsNot Nothing AndAlso MyReport.Name.Length > 35 Then
 				dr.Text = MyReport.Name.Substring(0, Math.Min(35, MyReport.Name.Length)) & "..."
 			Else
 				dr.Text = MyReport.Name
