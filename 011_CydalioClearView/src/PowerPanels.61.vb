@@ -14,8 +14,8 @@ Partial Public Class PowerPanels
 
     ''' <summary>
     ''' Counts the printable widgets on every sheet of the active report, then previews one widget
-    ''' on its own or several as one combined document. Every exception is caught and dropped, so a
-    ''' failure shows the user nothing.
+    ''' on its own or several as one combined document. Failures are caught, and most are reported
+    ''' to the user in a message.
     ''' </summary>
     Private Sub Print()
         If Me.CurrentDocument Is Nothing Then Exit Sub
@@ -101,6 +101,7 @@ Partial Public Class PowerPanels
                                                         printDocument = printWrapper.MakeDoc(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
                                                         printDocument.Preview()
                                                     Catch ex As Exception
+                                                        MessageBox.Show(ex.Message)
                                                     End Try
 
                                                 Else
@@ -139,6 +140,7 @@ Partial Public Class PowerPanels
                                                                 ' constructor throw, and the Catch below swallows
                                                                 ' that.
                                                                 bm = New Bitmap(segButtonControl.Width, segButtonControl.Height)
+                                                                Using bm
                                                                 DrawControlToBitmap(segButtonControl, bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
                                                                 imgAlign = New C1.C1Preview.ImageAlign
                                                                 imgAlign.BestFit = True
@@ -150,6 +152,7 @@ Partial Public Class PowerPanels
                                                                 printDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
                                                                 printDocument.EndDoc()
                                                                 printDocument.Preview()
+                                                                End Using
                                                             Catch ex As Exception
                                                             End Try
 
@@ -166,6 +169,7 @@ Partial Public Class PowerPanels
                 Case Is > 1
                     ' The items added here are shown together in a single preview.
                     Dim c1MultiDoc As New C1.C1Preview.C1MultiDocument()
+                    Dim segBitmaps As New List(Of Bitmap)()
 
                     For Each sheetSrc In mReport.CVReportSheets
                         If Not sheetSrc.MainPanel.SmartPanelGroups Is Nothing AndAlso sheetSrc.MainPanel.SmartPanelGroups.Count > 0 Then
@@ -191,9 +195,9 @@ Partial Public Class PowerPanels
                                                     ' Every item of the combined document is switched to
                                                     ' landscape after the wrapper has built it from
                                                     ' CVPageSettings.
-                                                    printDocument.PageLayouts.Default.PageSettings.Landscape = True
-                                                    printDocument.DefaultUnit = CType(5, C1.C1Preview.UnitTypeEnum)
                                                     If Not printDocument Is Nothing Then
+                                                        printDocument.PageLayouts.Default.PageSettings.Landscape = True
+                                                        printDocument.DefaultUnit = CType(5, C1.C1Preview.UnitTypeEnum)
                                                         c1MultiDoc.Items.Add(printDocument)
                                                     End If
                                                 Else
@@ -209,6 +213,24 @@ Partial Public Class PowerPanels
                                                         chrtDocument.EndDoc()
                                                         If Not chrtDocument Is Nothing Then
                                                             c1MultiDoc.Items.Add(chrtDocument)
+                                                        End If
+                                                    Else
+                                                        If smartPanelObj.Controls(0).GetType.BaseType Is GetType(Cydalio.BIAnalysis.Segmentation.SegmentationControl) Then
+                                                            Dim segDocument As CVPrintDocument = New CVPrintDocument(Me.CVPageSettings)
+                                                            Dim segButtonControl As Cydalio.BIAnalysis.Segmentation.SegmentationControl = DirectCast(smartPanelObj.Controls(0), Cydalio.BIAnalysis.Segmentation.SegmentationControl)
+                                                            Dim bm As Bitmap = New Bitmap(segButtonControl.Width, segButtonControl.Height)
+                                                            segBitmaps.Add(bm)
+                                                            DrawControlToBitmap(segButtonControl, bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
+                                                            Dim imgAlign As C1.C1Preview.ImageAlign = New C1.C1Preview.ImageAlign
+                                                            imgAlign.BestFit = True
+                                                            imgAlign.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
+                                                            imgAlign.KeepAspectRatio = True
+                                                            segDocument.PageLayouts.Default.PageSettings.Landscape = True
+                                                            segDocument.DefaultUnit = CType(5, C1.C1Preview.UnitTypeEnum)
+                                                            segDocument.StartDoc()
+                                                            segDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
+                                                            segDocument.EndDoc()
+                                                            c1MultiDoc.Items.Add(segDocument)
                                                         End If
                                                     End If
                                                 End If
@@ -226,11 +248,16 @@ Partial Public Class PowerPanels
 
                             c1MultiDoc.Preview()
                         Catch ex As Exception
+                            MessageBox.Show(ex.Message)
                         End Try
                     End If
+                    For Each segBitmap As Bitmap In segBitmaps
+                        segBitmap.Dispose()
+                    Next
             End Select
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
