@@ -64,6 +64,8 @@ Partial Public Class PowerPanels
                 End Using
 
             Catch ex As Exception
+            Finally
+                If imgLogo IsNot Nothing Then imgLogo.Dispose()
             End Try
         End Sub
 
