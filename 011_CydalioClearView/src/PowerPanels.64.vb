@@ -210,6 +210,7 @@ Partial Public Class PowerPanels
                                                                 If Not dlg Is Nothing Then
                                                                     dlg.Dispose()
                                                                 End If
+                                                                img.Dispose()
                                                             End Try
                                                         Catch ex As Exception
                                                         End Try
@@ -224,11 +225,12 @@ Partial Public Class PowerPanels
                     End If
                 Next
             Else
-                ' Only pivot tables and graphs are added to the combined document. A segmentation
-                ' view adds to the count but is not part of the multi-document preview.
+                ' Pivot tables, graphs and segmentation views are added to the combined document,
+                ' matching the count pass.
                 If lngDocCount > 1 Then
 
                     Dim documents As C1.C1Preview.C1MultiDocument = New C1.C1Preview.C1MultiDocument
+                    Dim images As New System.Collections.Generic.List(Of Bitmap)
                     For Each docPanel In docPanels.Sheets
                         If Not (docPanel.SmartPanelViewers Is Nothing) AndAlso docPanel.SmartPanelViewers.Count > 0 Then
                             For Each ctlr In docPanel.SmartPanelViewers
@@ -264,6 +266,24 @@ Partial Public Class PowerPanels
                                                         If Not pdc Is Nothing Then
                                                             documents.Documents.Add(pdc)
                                                         End If
+                                                    Else
+                                                        If picPanel.ContentPanels(0).GetType.BaseType Is GetType(SegmentationControl) Then
+                                                            Dim sdc As CVPrintDocument = New CVPrintDocument(CVPageSettings)
+                                                            Dim seg As SegmentationControl = picPanel.ContentPanels(0)
+                                                            sdc.PrintSettings.PrinterSettings.DefaultPageSettings.Landscape = True
+                                                            sdc.PageUnit = C1.C1Preview.UnitTypeEnum.Inch
+                                                            sdc.StartDoc()
+                                                            Dim segImg As New Bitmap(seg.Width, seg.Height)
+                                                            images.Add(segImg)
+                                                            DrawControlToBitmap(seg, segImg, New Rectangle(0, 0, seg.Width, seg.Height))
+                                                            Dim segAlign As C1.C1Preview.ImageAlign = New C1.C1Preview.ImageAlign
+                                                            segAlign.BestFit = True
+                                                            segAlign.AlignHorz = ImageAlignHorzEnum.Near
+                                                            segAlign.KeepAspectRatio = True
+                                                            sdc.DrawImage(segImg, "100%", "100%", segAlign)
+                                                            sdc.EndDoc()
+                                                            documents.Documents.Add(sdc)
+                                                        End If
                                                     End If
                                                 End If
                                             End If
@@ -287,6 +307,9 @@ Partial Public Class PowerPanels
                                 If Not dlg Is Nothing Then
                                     dlg.Dispose()
                                 End If
+                                For Each usedImg As Bitmap In images
+                                    usedImg.Dispose()
+                                Next
                             End Try
                         Catch ex As Exception
                         End Try
