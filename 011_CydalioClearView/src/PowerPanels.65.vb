@@ -87,7 +87,7 @@ Partial Public Class PowerPanels
 			End Using
 
 		Catch ex As Exception
-
+			System.Windows.Forms.MessageBox.Show(Me, ex.Message, "Page Setup", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
 		End Try
 
 		Me.SetCursor(Cursors.Default)
