@@ -82,7 +82,6 @@ Partial Public Class PowerPanels
                 ' visible text.
                 If String.IsNullOrEmpty(sText) Then sText = "Unknown"
                 k1.Text = sText
-                k1.ToolTip = k1.Text
                 ' Long captions are cut for the menu, e.g. a 25-character caption shows its
                 ' first 20 characters plus "...".
                 If sText.Length > 20 Then
