@@ -36,7 +36,7 @@ Partial Public Class PowerPanels
                 SetPanelProgress(CurrentApplication.Interface.GetMessage("BIA_LoadingGraphNamed").Construct() & "...", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And Not mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso Not mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = True
                     End If
                 End If
@@ -45,7 +45,7 @@ Partial Public Class PowerPanels
                 SetPanelProgress(CurrentApplication.Interface.GetMessage("Generic_Loading").Construct() & "...", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And Not mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso Not mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = True
                     End If
                 End If
@@ -58,7 +58,7 @@ Partial Public Class PowerPanels
                 End If
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = False
                     End If
                 End If
@@ -73,7 +73,7 @@ Partial Public Class PowerPanels
             Case RankTrendTableEvents.GraphLoaded, RankTrendTableEvents.LoadingFailed, RankTrendTableEvents.StatisticsLoaded, RankTrendTableEvents.TableLoaded
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = False
                     End If
                 End If
@@ -84,7 +84,7 @@ Partial Public Class PowerPanels
                         Dim myError As Cydalio.Common.ErrorInfo.ApplicationError = CType(MyData, Cydalio.Common.ErrorInfo.ApplicationError)
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                             Dim myErrorPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                            myErrorPanel.Viewers(0).ErrorMessage = MyData.ToString()
+                            If myErrorPanel.Viewers.Count > 0 Then myErrorPanel.Viewers(0).ErrorMessage = MyData.ToString()
                             If myErrorPanel.Viewers.Count > 0 AndAlso Not myErrorPanel.Viewers(0).ShowError Then
                                 myErrorPanel.Viewers(0).ShowError = True
                             End If
@@ -105,7 +105,7 @@ Partial Public Class PowerPanels
                 SetPanelProgress(CurrentApplication.Interface.GetMessage("BIA_LoadingGraphNamed").Construct() & " (Trend info...)", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And Not mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso Not mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = True
                     End If
                 End If
@@ -119,7 +119,7 @@ Partial Public Class PowerPanels
                 SetPanelProgress(CurrentApplication.Interface.GetMessage("BIA_LoadingGraphNamed").Construct() & " (Statistics info...)", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType() Is GetType(Cydalio.Win.Controls.SmartPanel) Then
                     Dim mySmartPanel As Cydalio.Win.Controls.SmartPanel = CType(MySender.Parent, Cydalio.Win.Controls.SmartPanel)
-                    If mySmartPanel.Viewers.Count > 0 And Not mySmartPanel.Viewers(0).ShowProgress Then
+                    If mySmartPanel.Viewers.Count > 0 AndAlso Not mySmartPanel.Viewers(0).ShowProgress Then
                         mySmartPanel.Viewers(0).ShowProgress = True
                     End If
                 End If
