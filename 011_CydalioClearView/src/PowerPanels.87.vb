@@ -109,6 +109,8 @@ Partial Public Class PowerPanels
             mySP.SetDocumentChanged()
 
         Catch ex As System.Exception
+            IsDocumentChanged = False
+            MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
