@@ -55,8 +55,8 @@ Partial Public Class PowerPanels
         End If
 
         If Segmentation IsNot Nothing Then
-            ' An exception anywhere in this block stops filling the groups partway. Items already
-            ' added stay, and the Initialise calls below still run.
+            ' An exception anywhere in this block stops filling the groups partway. The groups are
+            ' then emptied and the error traced, and the Initialise calls below still run.
             Try
                 Dim data As SAData = Segmentation.AnalysisData
                 If data IsNot Nothing Then
@@ -116,9 +116,10 @@ Partial Public Class PowerPanels
                                 End If
                             End If
                         Next
+                    End If
 
-                        ' This sits inside the attribute branch, so the measure button only
-                        ' appears when at least one attribute exists.
+                        ' This sits outside the attribute branch, so the measure button
+                        ' appears even when no attribute exists.
                         Dim saMeasure As SAMeasure = data.Measure
                         Dim olapMeasure As Cydalio.Connectors.Olap.Measure = Nothing
                         If saMeasure IsNot Nothing Then olapMeasure = saMeasure.Measure
@@ -174,8 +175,11 @@ Partial Public Class PowerPanels
                             Next
                         End If
                     End If
-                End If
             Catch ex As Exception
+                Me.rgSegmentationDimensions.Items.Clear()
+                Me.rgSegmentationMeasures.Items.Clear()
+                Me.rgSegmentationFilters.Items.Clear()
+                System.Diagnostics.Trace.TraceError(ex.ToString())
             End Try
         End If
 
