@@ -127,7 +127,6 @@ Partial Public Class PowerPanels
             RTBSegViewSelectedJ.Name = "RTBSegmentation3AnalyzeJ'"
             RTBSegViewSelectedJ.Text = "J"
 
-            RTSegViewSelected.Items.Add(RLSegViewSegments)
             RTSegViewSelected.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
             RTSegViewSelected.Items.Add(RTBSegViewSelectedA)
             RTSegViewSelected.Items.Add(RTBSegViewSelectedB)
