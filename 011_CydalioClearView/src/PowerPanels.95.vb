@@ -75,14 +75,11 @@ Partial Public Class PowerPanels
                 Case Me.PivotTable IsNot Nothing
 
                     PivotTableO = Me.PivotTable
-                    If PivotTableO Is Nothing Then Exit Sub
-                    If PivotTableO.SegmentList Is Nothing Then Exit Sub
-                    ' Exiting here also skips the view-button, explorer and type-button updates
-                    ' below. The new type has already been stored, but no type button is left
-                    ' checked.
-                    If PivotTableO.SegmentList.Count <= 0 Then Exit Sub
-
-                    PivotTableO.ExecuteOperation(PivotTableOperations.ApplySegmentation, SegmentationO)
+                    ' A missing or empty segment list skips only the apply. The view-button,
+                    ' explorer and type-button updates below still run.
+                    If PivotTableO IsNot Nothing AndAlso PivotTableO.SegmentList IsNot Nothing AndAlso PivotTableO.SegmentList.Count > 0 Then
+                        PivotTableO.ExecuteOperation(PivotTableOperations.ApplySegmentation, SegmentationO)
+                    End If
 
                 Case Me.SegmentationControl IsNot Nothing
 
