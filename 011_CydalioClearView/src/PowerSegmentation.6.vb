@@ -91,7 +91,7 @@ Partial Public Class PowerSegmentation
             If MySheetType.ReportGroupTypes.Count <= 0 Then Exit Sub
 
             Dim MyGroupType As ReportGroupType = MySheetType.ReportGroupTypes(0)
-            If MyGroupType.ReportPanelTypes.Count < 0 Then Exit Sub
+            If MyGroupType.ReportPanelTypes.Count <= 0 Then Exit Sub
 
             Dim MyPanelType As ReportPanelType = MyGroupType.ReportPanelTypes(0)
             MyPanelType.Name = MySolutionFile.Name
@@ -111,6 +111,7 @@ Partial Public Class PowerSegmentation
 
             Cube.SaveToFile(MyReportPanel.PanelFile.FullName, True)
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(Me, ex.Message)
         End Try
     End Sub
 

@@ -37,7 +37,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
 
             If MyReportSheetType.ReportGroupTypes.Count <= 0 Then Exit Sub
             Dim MyReportGroupType As ReportGroupType = MyReportSheetType.ReportGroupTypes(0)
-            If MyReportGroupType.ReportPanelTypes.Count < 0 Then Exit Sub
+            If MyReportGroupType.ReportPanelTypes.Count <= 0 Then Exit Sub
             Dim MyReportPanelType As ReportPanelType = MyReportGroupType.ReportPanelTypes(0)
 
             MyReportFile.AddReport(MyReportSheetTypes, New LinkedParameters, String.Empty, False)
