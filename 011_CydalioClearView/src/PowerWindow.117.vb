@@ -89,6 +89,7 @@ Partial Class PowerWindow
                     Exit Sub
                 End If
             Next
+            CommandDockRight.Visible = False
 
         Else
             CommandDockRight.Visible = False

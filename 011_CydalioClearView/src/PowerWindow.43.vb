@@ -55,6 +55,7 @@ Partial Public Class PowerWindow
         Else
             Me.DockingTabRight.SelectedTab = Me.GraphStylesExplorer
         End If
+        Me.CommandDockRight.Visible = True
 
         ' The chart area group opens style tab 0 (this window's ribbon has no plot area or legend
         ' group).

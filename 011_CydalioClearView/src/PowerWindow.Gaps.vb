@@ -243,6 +243,7 @@ Partial Public Class PowerWindow
         Me.FilterExplorer.AddPivotFilterSource(MyTable)
         Me.FilterExplorer.Visible = True
         Me.DockingTabRight.SelectedTab = Me.FilterExplorer
+        Me.CommandDockRight.Visible = True
     End Sub
 
     ''' <summary>
@@ -255,6 +256,7 @@ Partial Public Class PowerWindow
         Me.CubeObjectsExplorer.IntializeDataExplorer(MyTable, False)
         Me.CubeObjectsExplorer.Visible = True
         Me.DockingTabRight.SelectedTab = Me.CubeObjectsExplorer
+        Me.CommandDockRight.Visible = True
         Me.SetPanelProgress("", False)
     End Sub
 
