@@ -151,7 +151,7 @@ Partial Public Class PivotTableWindow
     End Sub
 
     ''' <summary>
-    ''' Any exception is swallowed below. Controls set before the failure keep their new state, and
+    ''' Any exception is shown in a message below. Controls set before the failure keep their new state, and
     ''' the rest keep the disabled state from the caller.
     ''' </summary>
     Private Sub InitialiseDistibutionMenus(ByVal MyDistributionAnalysis As IDistributionAnalysis, ByVal MyRunDistribution As Boolean)
@@ -162,7 +162,7 @@ Partial Public Class PivotTableWindow
         ' This is an exact type match, so a subclass of PivotMeasure also exits here.
         If RSBDistributionSelected.Tag.GetType Is GetType(PivotMeasure) Then
             ' mvarFirstPass stays True while the controls are being set. It is reset at the end
-            ' even if an exception was swallowed.
+            ' even if an exception was caught.
             mvarFirstPass = True
         Else
             Exit Sub
@@ -266,7 +266,7 @@ Partial Public Class PivotTableWindow
             End If
 
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
 
         mvarFirstPass = False

@@ -153,6 +153,7 @@ Partial Public Class PowerWindow
             End If
 
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
 
         mvarFirstPass = False
