@@ -56,6 +56,7 @@ Partial Public Class PowerWindow
         RLGraph3DPie.Name = "RLGraph3DPie"
         RBGraph3DPie.Name = "RBGraph3DPie"
         RBGraph3DPieExploded.Name = "RBGraph3DPieExploded"
+        RBGraph3DPieStacked.Name = "RBGraph3DPieStacked"
 
         RLGraph2DPie.Text = "2D Pie"
         RBGraph2DPie.Text = "Pie in 2D"
@@ -150,8 +151,8 @@ Partial Public Class PowerWindow
     End Sub
 
     ''' <summary>
-    ''' Sets the current pivot graph to marker-only scatter. Unlike the pie handler, no ribbon
-    ''' refresh follows.
+    ''' Sets the current pivot graph to marker-only scatter, then refreshes the graph
+    ''' ribbon.
     ''' </summary>
     Private Sub OnGraphTypeScatter(ByVal MySender As Object, ByVal e As System.EventArgs)
         If MySender Is Nothing Then Exit Sub
@@ -164,6 +165,8 @@ Partial Public Class PowerWindow
             Case MySender Is RBGraph2dScatteredOnlyMarkers
                 MyPivotGraph.GraphType = Cydalio.Common.Graph.Graph2dType.ScatterOnlyMarkers
         End Select
+
+        RefreshGraphRibbon()
     End Sub
 
 #End Region
