@@ -59,7 +59,7 @@ Partial Public Class PowerWindow
         AddHandler RTBHeaderCompassSouth.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
         AddHandler RTBHeaderCompassEast.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
         AddHandler RTBHeaderCompassWest.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
-        AddHandler RBHeaderStyle.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
+        AddHandler RBHeaderStyle.Click, AddressOf Me.OnRBHeaderStyle
 
     End Sub
 
@@ -104,7 +104,7 @@ Partial Public Class PowerWindow
         AddHandler RTBFooterCompassSouth.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
         AddHandler RTBFooterCompassEast.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
         AddHandler RTBFooterCompassWest.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
-        AddHandler RBFooterStyle.Click, AddressOf Me.OnPivotGraph2DHeaderFooter
+        AddHandler RBFooterStyle.Click, AddressOf Me.OnRBFooterStyle
 
     End Sub
 
@@ -137,10 +137,12 @@ Partial Public Class PowerWindow
         Me.TxtHeaderText.Enabled = False
         Me.TxtFooterText.Enabled = False
 
-        ' CType gives Nothing when no MDI child is active. A child that is not a PivotGraph throws
-        ' instead.
-        Dim ObjPivotGraph As Cydalio.Win.OLAP.PivotGraph = CType(Me.ActiveMdiChild, Cydalio.Win.OLAP.PivotGraph)
-        If ObjPivotGraph Is Nothing Then Exit Sub
+        ' TryCast gives Nothing when no MDI child is active or the child is not a PivotGraph.
+        Dim ObjPivotGraph As Cydalio.Win.OLAP.PivotGraph = TryCast(Me.ActiveMdiChild, Cydalio.Win.OLAP.PivotGraph)
+        If ObjPivotGraph Is Nothing Then
+            mvarFiregraph = False
+            Exit Sub
+        End If
 
         Me.ToggleHeader.Pressed = ObjPivotGraph.Header.Visible
 
