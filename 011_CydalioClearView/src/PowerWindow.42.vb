@@ -61,6 +61,7 @@ Partial Public Class PowerWindow
 
             ' Leaves every control disabled and unpressed.
             If graph Is Nothing Then
+                mvarFiregraph = False
                 Exit Sub
             End If
 
