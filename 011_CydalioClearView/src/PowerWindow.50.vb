@@ -169,10 +169,10 @@ Partial Public Class PowerWindow
             RLLowAreaEndColor.Text = GetWord("Low Area End Color")
         End If
         If Not RLHighAreaSegments Is Nothing Then
-            RLHighAreaSegments.Text = GetWord("Low Area Segments")
+            RLHighAreaSegments.Text = GetWord("High Area Segments")
         End If
         If Not RLHighAreaEndColor Is Nothing Then
-            RLHighAreaEndColor.Text = GetWord("Low Area End Color")
+            RLHighAreaEndColor.Text = GetWord("High Area End Color")
         End If
 
         'Relational Parameters
