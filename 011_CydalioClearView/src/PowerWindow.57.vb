@@ -154,8 +154,8 @@ Partial Public Class PowerWindow
 			Exit Sub
 		End If
 
-		' Any exception in this block ends the call quietly, so a bad definition leaves no tab and
-		' no message.
+		' Any exception in this block ends the call with a message, so a bad definition leaves no
+		' tab.
 		Try
 
 			Dim MySolutionFilename As String = mvarCaller.SolutionClient.Solutions(0).GetRepositoryReportFileName()
@@ -217,6 +217,8 @@ Partial Public Class PowerWindow
 			MySingleReport.Execute()
 
 		Catch ex As Exception
+			IsDocumentChanged = False
+			System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
 		End Try
 
 	End Sub
