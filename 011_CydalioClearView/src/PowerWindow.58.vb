@@ -185,6 +185,7 @@ Partial Public Class PowerWindow
         ' commands are enabled whatever the selection is.
         If ribOLAPMeasuresCalculate.Enabled Then
             FillCellsMenus(MyPivotTable)
+            ribOLAPCellsDrillLevels.Enabled = (ribOLAPCellsDrillLevels.Items.Count > 0)
 
             ribOLAPCellsDrillDown.Enabled = True
             ribOLAPCellsDrillColumns.Enabled = True
