@@ -59,4 +59,41 @@ Public Class CubeConnectionDialogTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The server list's Browse servers opens the network browser; Enter there before a computer is picked (Accept is
+    ''' off) leaves it open, and its Escape takes the list back to its first server.
+    ''' </summary>
+    <Fact>
+    Public Sub EnterInTheServerBrowserBeforeAComputerIsPickedLeavesItOpen()
+        Dim MyDirectory As String = IO.Path.Combine(IO.Path.GetTempPath(), "CubeConnectionDialogTests" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(MyDirectory)
+        Try
+            Dim MyClient As DataSourceClient = New Solution(New SolutionClient(), MyDirectory).DataSourceClient
+            Using MyDialog As New Cydalio.Win.Connection.DialogCubeConnection(MyClient, New ImageList(), ColorSchemaEnum.Blue)
+                MyDialog.Show()
+                Dim MyServers As InputComboBox = CType(MyDialog.Controls.OfType(Of C1InputPanel)().Single().Items.Single(Function(i) i.Name = "CboServers"), InputComboBox)
+                ' The key goes to the browser form as its KeyPreview hands it on.
+                Dim MyKey = Sub(MyForm As Form, MyCode As Keys) GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyForm, New Object() {New KeyEventArgs(MyCode)})
+                Dim MyOpenAfterEnter As Boolean = False
+                Dim MyTimer As New Timer() With {.Interval = 50}
+                AddHandler MyTimer.Tick, Sub()
+                                             Dim MyBrowser As Form = Application.OpenForms.OfType(Of Cydalio.Win.Connection.DialogSelectServer)().FirstOrDefault(Function(f) f.Visible)
+                                             If MyBrowser Is Nothing Then Exit Sub
+                                             MyTimer.Stop()
+                                             MyKey(MyBrowser, Keys.Enter)
+                                             MyOpenAfterEnter = MyBrowser.Visible
+                                             MyKey(MyBrowser, Keys.Escape)
+                                         End Sub
+                MyTimer.Start()
+                MyServers.SelectedIndex = MyServers.Items.Count - 2
+                MyTimer.Dispose()
+
+                Assert.True(MyOpenAfterEnter)
+                Assert.Equal("LOCALHOST", MyServers.Text)
+            End Using
+        Finally
+            IO.Directory.Delete(MyDirectory, True)
+        End Try
+    End Sub
+
 End Class
