@@ -50,15 +50,16 @@ Public Class FormDrillThrough
     Private Sub InitialiseControls(ByVal MyPivotTable As PivotTable, ByVal MyAction As Cydalio.Connectors.Olap.Action)
         Try
             Dim myAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
-            Dim imageStream As IO.Stream = myAssembly.GetManifestResourceStream("PowerPanels24.ico")
+            Using imageStream As IO.Stream = myAssembly.GetManifestResourceStream("PowerPanels24.ico")
 
-            Dim MyIcon As System.Drawing.Icon
+                Dim MyIcon As System.Drawing.Icon
 
-            ' A missing resource makes this throw; the catch below leaves the designer's icon in
-            ' place.
-            MyIcon = New System.Drawing.Icon(imageStream)
+                ' A missing resource makes this throw; the catch below leaves the designer's icon in
+                ' place.
+                MyIcon = New System.Drawing.Icon(imageStream)
 
-            If MyIcon IsNot Nothing Then Me.Icon = MyIcon
+                If MyIcon IsNot Nothing Then Me.Icon = MyIcon
+            End Using
 
         Catch ex As Exception
 
@@ -68,7 +69,7 @@ Public Class FormDrillThrough
         Try
 
             ' If this fails, DrillThroughTable stays Nothing. The export and max-rows handlers
-            ' check for that, and ExecuteQuery's own catch shows the error.
+            ' check for that, and so does ExecuteQuery.
             Me.DrillThroughTable = Cydalio.Win.OLAP.AdomdDrillThroughTable.CreateInstance(MyPivotTable, MyAction)
 
             ' Read once here, from the designer's Office2010Black style. Setting ColorSchema later
@@ -82,7 +83,7 @@ Public Class FormDrillThrough
             Me.PageDrillThroughSource.Controls.Add(Me.DrillThroughTable)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Drill Through", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
 
         End Try
@@ -103,6 +104,7 @@ Public Class FormDrillThrough
 
     Private Sub ExecuteQuery()
         Try
+            If Me.DrillThroughTable Is Nothing Then Exit Sub
             Me.DrillThroughTable.ExecuteQuery()
 
         Catch ex As Exception
