@@ -340,6 +340,31 @@ Public Class SolutionsExplorerTests
     End Sub
 
     <Fact>
+    Public Sub ADataSourceScanFindsTheReportOnItAndItsDialogIsAccepted()
+        Try
+            OpenSolution()
+            Dim MyName As String = Path.GetFileName(mvarFolder)
+            Dim MyFound As String = Nothing
+            Dim MyAccepted As Boolean = False
+            WhenShown(Function(f) TypeOf f Is FormScanDataSourceObjects,
+                      Sub(f)
+                          Dim MyBar As C1.Win.C1Ribbon.C1StatusBar = FindAll(Of C1.Win.C1Ribbon.C1StatusBar)(f).Single()
+                          Dim MyButton = Function(MyText As String) MyBar.RightPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = MyText)
+                          CType(FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(f).Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(i) i.Name = "ButtonScan"), C1.Win.C1InputPanel.InputButton).PerformClick()
+                          MyFound = MyBar.LeftPaneItems.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(b) b.Name = "RLFoundObjects").Text
+                          MyButton("ButtonOK").PerformClick()
+                          MyAccepted = CType(f, FormScanDataSourceObjects).DialogOk
+                          If f.Visible Then MyButton("ButtonCancel").PerformClick()
+                      End Sub)
+            ClickMenu(Node(MyName, "Data sources", "Sales"), "Tools", "Scan Data Source Objects...")
+            Assert.Equal("1 object(s) found", MyFound)
+            Assert.True(MyAccepted)
+        Finally
+            Unregister(mvarFolder)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AServerAddedOrADataSourcePastedIsListedAtOnce()
         Try
             OpenSolution()
