@@ -248,4 +248,39 @@ Public Class PrintTests
         Assert.False(MyPreviewed)
     End Sub
 
+    ''' <summary>Print of a report of a pivot and a segmentation previews both in one document, the segmentation as its picture.</summary>
+    <Fact>
+    Public Sub PrintOfAReportOfAPivotAndASegmentationPreviewsBoth()
+        Dim MySource As DataSource = SampleSource()
+        Dim MyError As Cydalio.Common.ErrorInfo.ApplicationError = Nothing
+        Assert.True(MySource.Solution.DataSourceClient.RegisterDatasource(MySource, MyError))
+        Dim MyData As New Cydalio.BIAnalysis.Segmentation.SAData()
+        MyData.MemberData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.MemberFromUniqueName("[Product].[Product].[Category].&[Bikes]")))
+        MyData.MeasureData.Add(New Cydalio.OlapParser.ParserObject(MySource.Cube.Measures("[Measures].[Sales Amount]")))
+        MyData.DataSource = MySource
+        Dim MySheets As New ReportSheetTypes
+        Dim MySheet As New ReportSheetType("Sheet 1", MySource.ConnectionString)
+        Dim MyGroup As New ReportGroupType("Group 1")
+        MyGroup.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.MDXQuery, New PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Product].[Product].[Category].MEMBERS} ON ROWS FROM [Sales]"), "PowerPanel 1") With {.DataSource = MySource})
+        MyGroup.ReportPanelTypes.Add(New ReportPanelType(QueryTypeEnum.Segmentation, MyData, "PowerPanel 2", QueryUsageMode.Normal) With {.DataSource = MySource})
+        MySheet.ReportGroupTypes.Add(MyGroup)
+        MySheets.Add(MySheet)
+        mvarWindow.Show()
+        CType(mvarWindow, Cydalio.ClearView.IExecuteDocuments).Execute(MySheets, True)
+        Wait()
+        Dim MyDocument As C1.C1Preview.C1MultiDocument = Nothing
+        Using MyTimer As New Timer With {.Interval = 200}
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyPreview As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Print Preview")
+                                         If MyPreview Is Nothing Then Return
+                                         MyDocument = TryCast(CType(MyPreview, C1.Win.C1Preview.C1PrintPreviewDialog).Document, C1.C1Preview.C1MultiDocument)
+                                         MyPreview.Close()
+                                     End Sub
+            MyTimer.Start()
+            Click("RBPrintPrint")
+        End Using
+        Assert.NotNull(MyDocument)
+        Assert.Equal(2, MyDocument.Items.Count)
+    End Sub
+
 End Class
