@@ -74,6 +74,29 @@ Public Class ExportMailTests
         End Try
     End Sub
 
+    ''' <summary>A pivot's row headers that read as numbers (its years) are written as its other headers are, not left empty.</summary>
+    <Fact>
+    Public Sub ExportToExcelWritesAPivotsYearHeaders()
+        Dim MySource As Cydalio.Solutions.DataSource = SampleSource()
+        ExecuteReport(MySource, New Cydalio.Olap.Data.PivotData(MySource.Cube, "SELECT {[Measures].[Quantity]} ON COLUMNS, {[Date].[Calendar].[Year].MEMBERS} ON ROWS FROM [Sales]"))
+        Wait()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        Dim MyPicked As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".xls")
+        WithDialog(Of Form)(Sub() Click("RBSaveAsExcel"), Sub(d)
+                                                              FindAll(Of ComboBox)(d).Single(Function(c) c.Text.EndsWith(".xls")).Text = MyPicked
+                                                              FindAll(Of Button)(d).Single(Function(b) b.Text = "Save").PerformClick()
+                                                          End Sub)
+        Try
+            Using MyStream As FileStream = File.OpenRead(MyPicked)
+                Dim MySheet As NPOI.SS.UserModel.ISheet = New NPOI.HSSF.UserModel.HSSFWorkbook(MyStream).GetSheetAt(0)
+                Assert.Contains("2023", Text(MyTable))
+                Assert.Equal(Text(MyTable), Text(MySheet, MyTable.Rows.Count, MyTable.Cols.Count))
+            End Using
+        Finally
+            File.Delete(MyPicked)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SendAsExcelWritesTheMessageWithTheWorkbookAttached()
         PasteIntoDashboard()
