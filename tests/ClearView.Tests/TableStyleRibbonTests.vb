@@ -165,4 +165,40 @@ Public Class TableStyleRibbonTests
         End Try
     End Sub
 
+    ''' <summary>A table style deleted in the load dialog is not what its Accept then loads: the dialog stays open until cancelled.</summary>
+    <Fact>
+    Public Sub ATableStyleDeletedInTheLoadDialogIsNotLoaded()
+        Dim MyTable As Cydalio.Win.OLAP.PivotTable = ExecuteSampleReport()
+        Dim MyName As String = "Test " & Guid.NewGuid.ToString("N")
+        Dim MyGallery As RibbonGallery = StylesGroup("RGTableStyles").Items.OfType(Of RibbonGallery)().Single()
+        Try
+            MyGallery.Items.Cast(Of RibbonItem)().Single(Function(i) i.Name = "RGT_TableStyle3").PerformClick()
+            WhenShown(Of DialogSavePivotStyle)(Sub(d) FindAll(Of C1.Win.C1InputPanel.C1InputPanel)(d).Single().Items.Cast(Of C1.Win.C1InputPanel.InputComponent)().Single(Function(i) i.Name = "txtName").Text = MyName)
+            StylesItem(Of RibbonButton)("RGTableStyles", "RBTableStyleSave").PerformClick()
+            MyGallery.Items.Cast(Of RibbonItem)().Single(Function(i) i.Name = "RGT_TableStyle5").PerformClick()
+
+            Dim MyTimer As New Timer With {.Interval = 100}
+            SampleWindowTests.mvarAnswers.Add(MyTimer)
+            AddHandler MyTimer.Tick, Sub()
+                                         Dim MyDialog As DialogLoadPivotStyle = Application.OpenForms.OfType(Of DialogLoadPivotStyle)().FirstOrDefault(Function(f) f.Visible)
+                                         If MyDialog Is Nothing Then Return
+                                         MyTimer.Stop()
+                                         Dim MyList As ListView = FindAll(Of ListView)(MyDialog).Single()
+                                         Dim MyBounds As Rectangle = MyList.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = MyName).Bounds
+                                         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(MyList, {New MouseEventArgs(MouseButtons.Left, 1, MyBounds.Left + 2, MyBounds.Top + 2, 0)})
+                                         Dim MyBar As C1StatusBar = FindAll(Of C1StatusBar)(MyDialog).Single()
+                                         MyBar.LeftPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = "ButtonDelete").PerformClick()
+                                         MyBar.RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = "ButtonOK").PerformClick()
+                                         If MyDialog.Visible Then MyBar.RightPaneItems.Cast(Of RibbonItem)().Single(Function(b) b.Name = "ButtonCancel").PerformClick()
+                                     End Sub
+            MyTimer.Start()
+            StylesItem(Of RibbonButton)("RGTableStyles", "RBTableStyleLoad").PerformClick()
+
+            Assert.DoesNotContain(mvarWindow.SolutionClient.SolutionPivotStyles.Cast(Of SolutionPivotStyle)(), Function(p) p.Name = MyName)
+            Assert.Equal(Color.DarkOrange.ToArgb(), MyTable.GetCellStyle(MyTable.Rows.Fixed, 0).BackColor.ToArgb())
+        Finally
+            mvarWindow.SolutionClient.UnRegisterPivotStyle(MyName)
+        End Try
+    End Sub
+
 End Class
