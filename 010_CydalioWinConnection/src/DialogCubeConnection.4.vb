@@ -249,7 +249,7 @@ Partial Public Class DialogCubeConnection
             End If
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Select Cube", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Exceptions are caught above, so this line also runs after a failure.

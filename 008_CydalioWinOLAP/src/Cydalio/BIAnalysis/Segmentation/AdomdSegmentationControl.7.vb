@@ -140,8 +140,6 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                         Next
                 End Select
                 myLevel.SAMembers = myMySAMembers
-            Catch ex As System.Exception
-                Throw
             Finally
                 Cursor = Cursors.Default
             End Try
