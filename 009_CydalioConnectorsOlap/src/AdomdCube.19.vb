@@ -9,7 +9,8 @@ Partial Public Class AdomdCube
 #Region "OLAP 2000 (ADOMD 8.0) sub-routines"
 	''' <summary>
 	''' Returns the cube's actions for one coordinate. It tries positional restrictions first, then
-	''' named ones, then the 2005 lookup, and swallows every error along the way.
+	''' named ones, then the 2005 lookup. Errors in its own two passes are swallowed; an error in the 2005
+	''' lookup reaches the caller.
 	''' </summary>
 	Private Function GetAllActions2000(ByVal MyCoordinate As String) As Actions
 		Dim RetVal1 As Actions

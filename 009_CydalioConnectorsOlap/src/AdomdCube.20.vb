@@ -123,8 +123,6 @@ Partial Public Class AdomdCube
                     End If
                 Next
             End If
-        Catch ex As Exception
-            Throw
         Finally
 
             ' Runs on every exit; an exception still reaches the caller rather than a partial list.

@@ -350,8 +350,8 @@ Public Class AdomdDAXResult
                 End If
             End If
             ' ExecuteCancelled fires here as soon as the command is cancelled.
-            ' OnRunWorkerCompleted raises it again only when the worker saw the pending cancel
-            ' before starting the query.
+            ' OnRunWorkerCompleted raises it again when the worker sees the pending cancel,
+            ' before or after the query.
             RaiseEvent ExecuteCancelled(Me)
         Catch aex As AdomdException
             mvarLastError = New ApplicationError(
