@@ -685,8 +685,7 @@ Public Class CVExcel
     ''' <summary>
     ''' Writes a flex cell's display text into an Excel cell. "12.5%" is stored as 0.125. A numeric
     ''' text without "%" leaves the cell's existing value untouched, and an empty cell gets the
-    ''' number. Anything else is stored as the
-    ''' display text.
+    ''' number. Anything else is stored as the display text.
     ''' </summary>
     Private Sub SetCellValue(ByVal MyRange As C1.Win.C1FlexGrid.CellRange, ByVal MyCell As XLCell, Optional ByVal MyCheckNumeric As Boolean = True, Optional ByVal MyCheckImage As Boolean = False)
         Dim bIsPercentage As Boolean

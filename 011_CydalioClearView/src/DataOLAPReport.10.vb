@@ -74,7 +74,7 @@ Partial Public Class DataOlapReport
 #Region " Time Functions "
     ''' <summary>
     ''' PeriodsToDate, ParallelPeriod and LastPeriods carry the member as their Tag; only
-    ''' PeriodsToDate gets a submenu, and the other two entries rely on their click handlers alone.
+    ''' PeriodsToDate gets a submenu, and the other entries rely on their click handlers alone.
     ''' </summary>
     Private Sub PrepareTimeFunctions(ByRef MyMenu As System.Windows.Forms.ToolStripMenuItem, ByVal MyOwner As Member)
         Dim mnuTime As System.Windows.Forms.ToolStripMenuItem

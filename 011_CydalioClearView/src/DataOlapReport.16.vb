@@ -59,7 +59,8 @@ Partial Public Class DataOlapReport
         Dim o As Object
         Dim i As Integer
         Dim [next] As ListViewItem
-        ' Only acts when exactly one item is selected and it can move that way. The owner is still refreshed otherwise.
+        ' Only acts when exactly one item is selected and it can move that way. The owner is
+        ' still refreshed otherwise.
         If Me.SelectedItems.Count = 1 AndAlso Not (MoveUp AndAlso Me.SelectedItems(0).Index = 0) AndAlso Not (Not MoveUp AndAlso Me.SelectedItems(0).Index = Me.Items.Count - 1) Then
             ' The item is cloned before removal and the clone is inserted, so the moved entry
             ' is a new ListViewItem; code holding the old item no longer finds it in the list.

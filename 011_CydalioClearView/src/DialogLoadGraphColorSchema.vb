@@ -186,11 +186,6 @@ Public Class DialogLoadGraphColorSchema
     OnButtonOkClick(Nothing, EventArgs.Empty)
   End Sub
 
-  ''' <summary>
-  ''' Selection is taken only from mouse-down hits, not from the ListView's own selection. Every
-  ''' click clears it and disables both buttons, and they are enabled again only when the item under
-  ''' the mouse carries a SolutionGraphColorSchema in its Tag.
-  ''' </summary>
   Private Sub lvSelectedMembers_ItemSelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvSelectedMembers.ItemSelectionChanged
 
     ' Keyboard navigation moves the selection as a click does.
@@ -201,6 +196,11 @@ Public Class DialogLoadGraphColorSchema
 
   End Sub
 
+  ''' <summary>
+  ''' A mouse-down hit sets the selection (ItemSelectionChanged does so for the keyboard). Every
+  ''' click clears it and disables both buttons, and they are enabled again only when the item under
+  ''' the mouse carries a SolutionGraphColorSchema in its Tag.
+  ''' </summary>
   Private Sub lvSelectedMembers_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvSelectedMembers.MouseDown
 
     Me.ButtonOK.Enabled = False

@@ -242,10 +242,7 @@ Public Class ExceptionSource
             Next
 
         Catch ex As Exception
-            Me.Rows.Count = 0
-            Me.Rows.Fixed = 0
-            Me.Cols.Count = 0
-            Me.Cols.Fixed = 0
+            GridCommon.ClearGrid(Me)
             System.Diagnostics.Trace.TraceError(ex.ToString())
         End Try
 

@@ -583,6 +583,7 @@ Public Class FormScanDataSourceObjects
         Catch ex As Exception
         End Try
     End Sub
+
     Private Sub OnFormDisposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
         If Me.mvarBoldFont IsNot Nothing Then
             Me.mvarBoldFont.Dispose()

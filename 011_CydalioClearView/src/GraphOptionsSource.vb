@@ -158,11 +158,8 @@ Public Class GraphOptionsSource
             System.Windows.Forms.MessageBox.Show(ex.Message)
             'show the chart's actual values again without writing them back...
             mvarFirstPass = True
-            Try
-                InitialiseStyles(mvarPivotGraph)
-            Finally
-                mvarFirstPass = False
-            End Try
+            InitialiseStyles(mvarPivotGraph)
+            mvarFirstPass = False
         End Try
 
     End Sub

@@ -88,9 +88,6 @@ Partial Public Class PivotTableWindow
             If String.IsNullOrEmpty(Caption) Then Caption = "Unknown"
 
             FilterSplitButton.Text = Caption
-            ' Set before the caption is shortened below, so the tooltip always shows the full name
-            ' even when the button text is cut.
-            FilterSplitButton.ToolTip = ReplaceToolTip
 
             ' Captions over 20 characters keep their first 20 and gain "...", so a 25-character
             ' name shows as 23 characters.

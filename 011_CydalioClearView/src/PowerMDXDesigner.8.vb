@@ -39,12 +39,12 @@ Partial Public Class PowerMDXDesigner
             Dim assembly_i As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
             ' Obtain a stream to the carefully embedded resource.
             Using stream As System.IO.Stream = assembly_i.GetManifestResourceStream("PowerPanels24.ico")
-            ' Use the stream object to display the iconic resource.
-            Dim icon_i As New System.Drawing.Icon(stream)
-            ' Display the icon in the main window.
-            If Not icon_i Is Nothing Then
-                Me.Icon = icon_i
-            End If
+                ' Use the stream object to display the iconic resource.
+                Dim icon_i As New System.Drawing.Icon(stream)
+                ' Display the icon in the main window.
+                If Not icon_i Is Nothing Then
+                    Me.Icon = icon_i
+                End If
             End Using
         Catch ex As Exception
             Register.appEx(ex)

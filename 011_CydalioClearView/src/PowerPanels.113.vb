@@ -86,15 +86,12 @@ Partial Public Class PowerPanels
                         TotalValue = TotalValue + Value
                     Next
 
-                    ' A zero total still shows its average, count and sum. Example: a 2x3 array
-                    ' holding 1 to 6 gives count 6, sum 21.0000 and average 3.5000.
-                    If MyArray.Length > 0 Then
-                        ' Length counts every element across both dimensions, so this average is
-                        ' the sum over all cells.
-                        RLAverage.Text = UniversalMessages.msgAverage & ": " & FormatNumber(TotalValue / MyArray.Length, 4, TriState.True, TriState.False, TriState.True)
-                        RLCount.Text = UniversalMessages.msgCount & ": " & MyArray.Length.ToString
-                        RLSum.Text = UniversalMessages.msgSum & ": " & FormatNumber(TotalValue, 4, TriState.True, TriState.False, TriState.True)
-                    End If
+                    ' Example: a 2x3 array holding 1 to 6 gives count 6, sum 21.0000 and average
+                    ' 3.5000. Length counts every element across both dimensions, so this average
+                    ' is the sum over all cells.
+                    RLAverage.Text = UniversalMessages.msgAverage & ": " & FormatNumber(TotalValue / MyArray.Length, 4, TriState.True, TriState.False, TriState.True)
+                    RLCount.Text = UniversalMessages.msgCount & ": " & MyArray.Length.ToString
+                    RLSum.Text = UniversalMessages.msgSum & ": " & FormatNumber(TotalValue, 4, TriState.True, TriState.False, TriState.True)
                 End If
 
         End Select

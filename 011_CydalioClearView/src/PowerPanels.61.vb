@@ -101,7 +101,7 @@ Partial Public Class PowerPanels
                                                         printDocument = printWrapper.MakeDoc(Me.CVPageSettings, printInfo, AddressOf LongPrintOperation)
                                                         printDocument.Preview()
                                                     Catch ex As Exception
-                                                        MessageBox.Show(ex.Message)
+                                                        MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                                     End Try
 
                                                 Else
@@ -141,17 +141,17 @@ Partial Public Class PowerPanels
                                                                 ' that.
                                                                 bm = New Bitmap(segButtonControl.Width, segButtonControl.Height)
                                                                 Using bm
-                                                                DrawControlToBitmap(segButtonControl, bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
-                                                                imgAlign = New C1.C1Preview.ImageAlign
-                                                                imgAlign.BestFit = True
-                                                                imgAlign.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
-                                                                imgAlign.KeepAspectRatio = True
-                                                                ' A width and height of 100% with BestFit and
-                                                                ' KeepAspectRatio scale the snapshot to the page
-                                                                ' without distortion, centred horizontally.
-                                                                printDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
-                                                                printDocument.EndDoc()
-                                                                printDocument.Preview()
+                                                                    DrawControlToBitmap(segButtonControl, bm, New Rectangle(0, 0, segButtonControl.Width, segButtonControl.Height))
+                                                                    imgAlign = New C1.C1Preview.ImageAlign
+                                                                    imgAlign.BestFit = True
+                                                                    imgAlign.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
+                                                                    imgAlign.KeepAspectRatio = True
+                                                                    ' A width and height of 100% with BestFit and
+                                                                    ' KeepAspectRatio scale the snapshot to the page
+                                                                    ' without distortion, centred horizontally.
+                                                                    printDocument.RenderImage(bm, New C1.C1Preview.Unit("100%"), New C1.C1Preview.Unit("100%"), imgAlign)
+                                                                    printDocument.EndDoc()
+                                                                    printDocument.Preview()
                                                                 End Using
                                                             Catch ex As Exception
                                                             End Try
@@ -248,7 +248,7 @@ Partial Public Class PowerPanels
 
                             c1MultiDoc.Preview()
                         Catch ex As Exception
-                            MessageBox.Show(ex.Message)
+                            MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
                     End If
                     For Each segBitmap As Bitmap In segBitmaps
@@ -257,7 +257,7 @@ Partial Public Class PowerPanels
             End Select
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -234,9 +234,7 @@ Namespace Global.Cydalio.ClearView
                         End If
                     End If
 
-                    ' When UniqueName2 is set, MyPivotMeasure holds the result of the UniqueName2
-                    ' lookup, not the first one. The graph is skipped when the first set holds no
-                    ' measure.
+                    ' The graph is skipped when the first set holds no measure.
                     If MyPivotMeasures.Count <= 0 Then
                         Exit Sub
                     End If

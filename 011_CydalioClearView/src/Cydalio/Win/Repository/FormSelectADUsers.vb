@@ -298,7 +298,7 @@ Public Class FormSelectADUsers
             End Using
             End Using
         Catch ex As Exception
-            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         myRootNode.Expand()

@@ -317,10 +317,6 @@ Public Class FormSelectUserGroup
         Me.OnButtonOkClick(Nothing, EventArgs.Empty)
     End Sub
 
-    ''' <summary>
-    ''' Any mouse button press first clears the selection. A click on blank space or a row without a
-    ''' UserGroup tag therefore leaves Accept disabled.
-    ''' </summary>
     Private Sub lvSelectDataSource_ItemSelectionChanged(sender As Object, e As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles lvSelectDataSource.ItemSelectionChanged
 
         ' Keyboard navigation moves the selection as a click does.
@@ -330,6 +326,10 @@ Public Class FormSelectUserGroup
 
     End Sub
 
+    ''' <summary>
+    ''' Any mouse button press first clears the selection. A click on blank space or a row without a
+    ''' UserGroup tag therefore leaves Accept disabled.
+    ''' </summary>
     Private Sub lvSelectDataSource_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles lvSelectDataSource.MouseDown
 
         Dim myValue As Boolean
