@@ -324,21 +324,14 @@ Public Class AdomdMDXResult
         Try
             ' For server types other than None the open connection is closed as well. With None
             ' only the command is cancelled.
-            If Me.Server.ServerType <> OlapServerType.None Then
-                Dim runningCommand As AdomdCommand = mvarCommand
-                If Not runningCommand Is Nothing Then
-                    ' The worker disposes the command in its end-of-run cleanup.
-                    runningCommand.Cancel()
-                End If
-                If Not mvarConnection Is Nothing AndAlso mvarConnection.State = System.Data.ConnectionState.Open Then
-                    mvarConnection.Close()
-                End If
-            Else
-                Dim runningCommand As AdomdCommand = mvarCommand
-                If Not runningCommand Is Nothing Then
-                    runningCommand.Cancel()
-                End If
-
+            Dim closeConnection As Boolean = Me.Server.ServerType <> OlapServerType.None
+            Dim runningCommand As AdomdCommand = mvarCommand
+            If Not runningCommand Is Nothing Then
+                ' The worker disposes the command in its end-of-run cleanup.
+                runningCommand.Cancel()
+            End If
+            If closeConnection AndAlso Not mvarConnection Is Nothing AndAlso mvarConnection.State = System.Data.ConnectionState.Open Then
+                mvarConnection.Close()
             End If
             RaiseEvent ExecuteCancelled(Me)
 

@@ -223,9 +223,9 @@ Public Class PivotGraphSetting
             ' The attribute named "name" in lower case is read, wherever it stands.
             ' For example, <PivotGraphSetting id="1" name="Sales"> reads as "Sales".
             Dim name As String = mvarItemRoot.GetAttribute("name")
-            ' A missing name, or one of only whitespace, reads as "". A real name is returned
-            ' untrimmed, so " Sales " stays " Sales ".
-            If name Is Nothing OrElse name.Trim() = "" Then Return ""
+            ' A missing name reads as "" from GetAttribute, and one of only whitespace reads as "".
+            ' A real name is returned untrimmed, so " Sales " stays " Sales ".
+            If name.Trim() = "" Then Return ""
             Return name
         End Get
         Set(ByVal Value As String)

@@ -154,10 +154,13 @@ Namespace Network
             adSearch.SearchScope = SearchScope.OneLevel
 
             Dim r As SearchResult
+            Dim userEntry As DirectoryEntry
 
             Using results As SearchResultCollection = adSearch.FindAll
                 For Each r In results
-                    groupUsers.Add(r.GetDirectoryEntry.NativeGuid, r.GetDirectoryEntry.Properties("sAMAccountName").Value.ToString)
+                    userEntry = r.GetDirectoryEntry
+                    groupUsers.Add(userEntry.NativeGuid, userEntry.Properties("sAMAccountName").Value.ToString)
+                    userEntry.Dispose()
                 Next
             End Using
             adSearch.SearchRoot.Dispose()
