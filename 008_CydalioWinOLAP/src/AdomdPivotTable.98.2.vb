@@ -193,9 +193,6 @@ Partial Public Class AdomdPivotTable
                 End If
             End If
 
-        Catch ex As Exception
-            Grid.EndUpdate()
-            Throw
         Finally
             Grid.EndUpdate()
         End Try

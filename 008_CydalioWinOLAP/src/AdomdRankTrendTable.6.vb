@@ -47,8 +47,7 @@ Partial Public Class AdomdRankTrendTable
         OnPropertyChanged(Me, RankTrendTableEvents.RanksCalculated, Nothing)
         OnPropertyChanged(Me, RankTrendTableEvents.GridDrawing, Nothing)
 
-        ' Redraw is resumed after the Try, and also before a drawing error is passed on, so the
-        ' grid is redrawn even when drawing fails.
+        ' Redraw is resumed in the Finally, so the grid is redrawn even when drawing fails.
         SuspendGridRedraw()
         GridCommon.ClearGrid(Me)
         mvarIsDrawn = False
@@ -291,12 +290,9 @@ Partial Public Class AdomdRankTrendTable
                 AutoSizeCol(index)
             Next
 
-        Catch ex As Exception
+        Finally
             ResumeGridRedraw()
-            Throw
         End Try
-
-        ResumeGridRedraw()
 
         OnPropertyChanged(Me, RankTrendTableEvents.GridDrawn, Nothing)
 

@@ -167,8 +167,6 @@ Partial Public Class AdomdRankTrendTable
                 Call AutoSizeCol(a)
             Next
 
-        Catch ex As Exception
-            Throw
         Finally
             Call Me.EndUpdate()
         End Try

@@ -195,8 +195,8 @@ Namespace Global.Cydalio.BIAnalysis.Segmentation
                         End Select
                 End Select
 
-                MySegmentation.NotifyPropertyChanged = True
             Catch ex As System.Exception
+            Finally
                 MySegmentation.NotifyPropertyChanged = True
             End Try
             OnPropertyChanged(Me, SegmentationEvents.SegmentComputed, CObj(MySegmentation))
