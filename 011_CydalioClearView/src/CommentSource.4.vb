@@ -3,7 +3,6 @@ Partial Public Class CommentSource
 
     Private Sub TSButtonInserImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSButtonInserImage.Click
         Dim F As DataFormats.Format
-        Dim img As Image = Nothing
         Dim File As String
         Try
             OpenFileDialog1.Title = "Insert Image File"
@@ -18,11 +17,12 @@ Partial Public Class CommentSource
                 Exit Sub
             End If
             File = OpenFileDialog1.FileName
-            img = Image.FromFile(File)
             ' The picture is placed on the clipboard and pasted as a bitmap, so whatever the user
             ' had copied before is replaced.
-            ' The clipboard gets its own copy, since the picture from the file is disposed below.
-            Clipboard.SetImage(New Bitmap(img))
+            ' The clipboard gets its own copy, since the picture from the file is disposed here.
+            Using img As Image = Image.FromFile(File)
+                Clipboard.SetImage(New Bitmap(img))
+            End Using
             F = DataFormats.GetFormat(DataFormats.Bitmap)
             If RTBComments.CanPaste(F) Then
                 RTBComments.Paste(F)
@@ -31,10 +31,6 @@ Partial Public Class CommentSource
             ' Any failure on the way, such as an unreadable file or one that is not a valid image,
             ' ends here with this single message.
             MessageBox.Show("Unable to insert image format selected.", "RTE - Paste", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        Finally
-            If img IsNot Nothing Then
-                img.Dispose()
-            End If
         End Try
     End Sub
 

@@ -191,7 +191,7 @@ Public Class DialogLoadGraphColorSchema
     ' Keyboard navigation moves the selection as a click does.
     If Not e.IsSelected Then Exit Sub
     mvarSelectedListItem = e.Item
-    Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(SolutionGraphColorSchema)
+    Me.ButtonOK.Enabled = Me.SolutionGraphColorSchema IsNot Nothing
     Me.ButtonDelete.Enabled = Me.ButtonOK.Enabled
 
   End Sub

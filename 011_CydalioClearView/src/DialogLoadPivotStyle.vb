@@ -152,7 +152,7 @@ Public Class DialogLoadPivotStyle
         ' Keyboard navigation moves the selection as a click does.
         If Not e.IsSelected Then Exit Sub
         mvarSelectedListItem = e.Item
-        Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(SolutionPivotStyle)
+        Me.ButtonOK.Enabled = Me.SolutionPivotStyle IsNot Nothing
         Me.ButtonDelete.Enabled = Me.ButtonOK.Enabled
     End Sub
 

@@ -67,16 +67,9 @@ Public Class DialogOpenSolution
         ' === user selects the folder
         ' === check if the folder has correct structure
         Dim MyLocation As String = Nothing
-        Dim MyRepository As DirectoryInfo = Nothing
-        Try
-            MyRepository = New DirectoryInfo(ItemLocation)
-
-        Catch ex As Exception
-
-        End Try
         ' Only the folder's existence is tested; on failure the dialog stays open so the path can
         ' be corrected.
-        If MyRepository Is Nothing OrElse MyRepository.Exists = False Then
+        If Not Directory.Exists(ItemLocation) Then
             MyLocation = "Solution is not valid." & vbCr & vbLf
             MyLocation = MyLocation & "'" & ItemLocation & "'" & vbCr & vbLf
             MessageBox.Show(MyLocation, "Open solution", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -57,9 +57,9 @@ Partial Public Class PowerMDXEditor
                     If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             Dim myErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                            If myErrorPanel.Items.Count > 0 Then myErrorPanel.Items(0).ErrorData = MyData
-                            If myErrorPanel.Items.Count > 0 AndAlso Not myErrorPanel.Items(0).HasError Then
-                                myErrorPanel.Items(0).HasError = True
+                            If myErrorPanel.Items.Count > 0 Then
+                                myErrorPanel.Items(0).ErrorData = MyData
+                                If Not myErrorPanel.Items(0).HasError Then myErrorPanel.Items(0).HasError = True
                             End If
                         End If
                     End If

@@ -293,14 +293,8 @@ Public Class FormSelectRepositoryReportGroup
     End Sub
     Private Sub tvDataSources_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvDataSources.AfterSelect
         ' Keeps the selection in step with keyboard navigation as well as mouse clicks.
-        If e.Node Is Nothing OrElse e.Node.Tag Is Nothing Then
-            mvarSelectedNode = Nothing
-            Me.ButtonOK.Enabled = False
-            Return
-        End If
-
         mvarSelectedNode = e.Node
-        Me.ButtonOK.Enabled = mvarSelectedNode.Tag.GetType Is GetType(PowerPanels.Repositories.ReportGroup)
+        Me.ButtonOK.Enabled = Me.ReportGroup IsNot Nothing
     End Sub
 
 #Region " Hierarchical Renderings "

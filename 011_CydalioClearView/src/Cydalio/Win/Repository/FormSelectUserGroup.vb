@@ -322,7 +322,7 @@ Public Class FormSelectUserGroup
         ' Keyboard navigation moves the selection as a click does.
         If Not e.IsSelected Then Exit Sub
         mvarSelectedListItem = e.Item
-        Me.ButtonOK.Enabled = e.Item.Tag IsNot Nothing AndAlso e.Item.Tag.GetType Is GetType(UserGroup)
+        Me.ButtonOK.Enabled = Me.UserGroup IsNot Nothing
 
     End Sub
 

@@ -237,20 +237,12 @@ Public Class RepositoryAdminWindow
         ' GetManifestResourceStream returns Nothing when no resource has this exact manifest name,
         ' and the Icon constructor then throws.
         ThisStream = thisAssembly.GetManifestResourceStream("Network.Network.ico")
-        Try
+        Using ThisStream
             ThisIcon = New Icon(ThisStream)
-            Try
+            Using ThisIcon
                 AlphaImagelist.AddFromImage(ThisIcon, Me.ImageListRepository)
-            Finally
-                If ThisIcon IsNot Nothing Then
-                    ThisIcon.Dispose()
-                End If
-            End Try
-        Finally
-            If ThisStream IsNot Nothing Then
-                ThisStream.Dispose()
-            End If
-        End Try
+            End Using
+        End Using
 
         Me.ImageListRepository.Images.Add(Me.RBNewUsergroup.SmallImage)
 
