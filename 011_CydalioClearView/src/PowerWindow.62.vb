@@ -119,7 +119,7 @@ Partial Public Class PowerWindow
                     strText = "Unknown"
                 End If
                 btnAll.Text = strText
-                btnAll.ToolTip = btnAll.Text
+                btnAll.ToolTip = ToolTip
 
                 ' Names over 20 characters are cut to their first 20 plus "...", so a 25-character
                 ' name shows 23 characters. Empty names have already become "Unknown".
