@@ -73,7 +73,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(My.Resources.Drilling & "...", True)
                 If MySender.Tag IsNot Nothing AndAlso MySender.Tag.GetType Is GetType(SmartPanel) Then
                     objSmartPanelA = CType(MySender.Tag, SmartPanel)
-                    If objSmartPanelA.StatusIndicators.Count > 0 And Not objSmartPanelA.StatusIndicators(0).ShowBusy Then
+                    If objSmartPanelA.StatusIndicators.Count > 0 AndAlso Not objSmartPanelA.StatusIndicators(0).ShowBusy Then
                         objSmartPanelA.StatusIndicators(0).ShowBusy = True
                     End If
                 End If
@@ -87,7 +87,7 @@ Partial Public Class PowerWindow
             Case PivotTableEvents.AfterDrill, PivotTableEvents.OlapApplicationError, PivotTableEvents.AfterCellEdit, PivotTableEvents.BeforeCellEdit
                 If MySender.Tag IsNot Nothing AndAlso MySender.Tag.GetType Is GetType(SmartPanel) Then
                     objSmartPanelB = CType(MySender.Tag, SmartPanel)
-                    If objSmartPanelB.StatusIndicators.Count > 0 And objSmartPanelB.StatusIndicators(0).ShowBusy Then
+                    If objSmartPanelB.StatusIndicators.Count > 0 AndAlso objSmartPanelB.StatusIndicators(0).ShowBusy Then
                         objSmartPanelB.StatusIndicators(0).ShowBusy = False
                     End If
                 End If
@@ -97,7 +97,7 @@ Partial Public Class PowerWindow
                         oExcelError = CType(MyData, ApplicationError)
                         If MySender.Tag IsNot Nothing AndAlso MySender.Tag.GetType Is GetType(SmartPanel) Then
                             objSmartPanelC = CType(MySender.Tag, SmartPanel)
-                            objSmartPanelC.StatusIndicators(0).ErrorInfo = MyData
+                            If objSmartPanelC.StatusIndicators.Count > 0 Then objSmartPanelC.StatusIndicators(0).ErrorInfo = MyData
                             If objSmartPanelC.StatusIndicators.Count > 0 AndAlso Not objSmartPanelC.StatusIndicators(0).ShowError Then
                                 objSmartPanelC.StatusIndicators(0).ShowError = True
                             End If
