@@ -49,7 +49,8 @@ Partial Public Class PowerWindow
         ' A pivot with no dropped data source, outside OLAPSQL mode, never reaches the change
         ' dialog.
         If (mDataSource Is Nothing) AndAlso (mPivot.QueryUsageMode <> QueryUsageMode.OLAPSQL) Then
-            Dim mDialog As New FormPivotCreateDataSource(App)
+            Using mDialog As New FormPivotCreateDataSource(App)
+            End Using
             InitialisePivotTable(mPivot, mDataSource)
             Exit Sub
         End If
