@@ -250,10 +250,9 @@ Partial Public Class PowerPanels
 
                 If rsData.Slicers.Count > 0 Then
                     For Each o In rsData.Slicers
-                        ' A slicer without a Value leaves the whole method, so that slicer and any
-                        ' after it get no button.
+                        ' A slicer without a Value gets no button; the slicers after it still do.
                         If o.ServerObject Is Nothing Then
-                            Exit Sub
+                            Continue For
                         End If
                         btn = New C1.Win.C1Ribbon.RibbonButton
                         str = o.Caption

@@ -252,7 +252,7 @@ Partial Public Class PowerWindow
 
                 If VBcount(rsd.SlicerList) > 0 Then
                     For Each slicer As OlapParser.ParserObject In CType(rsd.SlicerList, List(Of OlapParser.ParserObject))
-                        If slicer.Dimension Is Nothing Then Exit Sub
+                        If slicer.Dimension Is Nothing Then Continue For
 
                         Dim mnu As New C1.Win.C1Ribbon.RibbonButton
                         ' Filter buttons use only the attribute name, with no fallback to another
