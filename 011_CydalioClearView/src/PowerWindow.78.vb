@@ -46,7 +46,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(ResText.Dimensions & "...", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If MyPanel.Indicators.Count > 0 And Not MyPanel.Indicators(0).Visible Then
+                    If MyPanel.Indicators.Count > 0 AndAlso Not MyPanel.Indicators(0).Visible Then
                         MyPanel.Indicators(0).Visible = True
                     End If
                 End If
@@ -60,7 +60,7 @@ Partial Public Class PowerWindow
                 End If
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If MyPanel.Indicators.Count > 0 And MyPanel.Indicators(0).Visible Then
+                    If MyPanel.Indicators.Count > 0 AndAlso MyPanel.Indicators(0).Visible Then
                         MyPanel.Indicators(0).Visible = False
                     End If
                 End If
@@ -75,7 +75,7 @@ Partial Public Class PowerWindow
             Case RankTrendTableEvents.ExecuteFinish, RankTrendTableEvents.ExecuteCancel, RankTrendTableEvents.ExecutionError, RankTrendTableEvents.ExecuteTimeout
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If MyPanel.Indicators.Count > 0 And MyPanel.Indicators(0).Visible Then
+                    If MyPanel.Indicators.Count > 0 AndAlso MyPanel.Indicators(0).Visible Then
                         MyPanel.Indicators(0).Visible = False
                     End If
                 End If
@@ -85,7 +85,7 @@ Partial Public Class PowerWindow
                     If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             Dim MyErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                            MyErrorPanel.Indicators(0).Data = MyData
+                            If MyErrorPanel.Indicators.Count > 0 Then MyErrorPanel.Indicators(0).Data = MyData
                             If MyErrorPanel.Indicators.Count > 0 AndAlso Not MyErrorPanel.Indicators(0).IsError Then
                                 MyErrorPanel.Indicators(0).IsError = True
                             End If
@@ -105,7 +105,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(ResText.Information & " (Trend info...)", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If MyPanel.Indicators.Count > 0 And Not MyPanel.Indicators(0).Visible Then
+                    If MyPanel.Indicators.Count > 0 AndAlso Not MyPanel.Indicators(0).Visible Then
                         MyPanel.Indicators(0).Visible = True
                     End If
                 End If
@@ -117,7 +117,7 @@ Partial Public Class PowerWindow
                 SetPanelProgress(ResText.Information & " (Statistics info...)", True)
                 If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     Dim MyPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                    If MyPanel.Indicators.Count > 0 And Not MyPanel.Indicators(0).Visible Then
+                    If MyPanel.Indicators.Count > 0 AndAlso Not MyPanel.Indicators(0).Visible Then
                         MyPanel.Indicators(0).Visible = True
                     End If
                 End If
