@@ -55,11 +55,11 @@ Partial Public Class PowerWindow
 
         C1Ribbon1.Minimized = False
 
-        ' True only while this reset runs. Because the Catch below swallows every error, it is
+        ' True only while this reset runs. Because the Catch below handles every error, it is
         ' cleared again even if a step fails. The early exit above leaves it unchanged.
         mvarFirstPass = True
 
-        ' Any exception here is swallowed. The remaining steps are skipped, so buttons and
+        ' Any exception here is reported. The remaining steps are skipped, so buttons and
         ' explorer panes already updated keep their new state.
         Try
 
@@ -177,7 +177,7 @@ Partial Public Class PowerWindow
             If Me.SegmentationExplorer.Visible Then
                 Me.SegmentationExplorer.Clear()
                 ' The cast requires SimulationSource to be a SegSimulationSource. Otherwise the
-                ' failure is swallowed and the viewer, chart and grid are not updated.
+                ' failure is reported and the viewer, chart and grid are not updated.
                 CType(Me.SegmentationExplorer.SimulationSource, SegSimulationSource).InitialiseControlState(MySegmentation, False)
                 Me.SegmentationExplorer.SegmentationViewer.SetSegmentation(MySegmentation)
                 Me.SegmentationExplorer.SegmentationChart.SetSegmentation(MySegmentation)
@@ -185,7 +185,7 @@ Partial Public Class PowerWindow
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
         mvarFirstPass = False
