@@ -102,7 +102,7 @@ Partial Public Class PowerWindow
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     SegmentationPanel = CType(MySender.Parent, SmartPanel)
 
-                    If SegmentationPanel.SubControls.Count > 0 And Not SegmentationPanel.SubControls(0).Visible Then
+                    If SegmentationPanel.SubControls.Count > 0 AndAlso Not SegmentationPanel.SubControls(0).Visible Then
                         SegmentationPanel.SubControls(0).Visible = True
                     End If
                 End If
@@ -114,7 +114,7 @@ Partial Public Class PowerWindow
 
                     ' The first sub-control is shown by ExecuteQuery and DisplayData and hidden by
                     ' these end-of-query events.
-                    If ResultSegmentationPanel.SubControls.Count > 0 And ResultSegmentationPanel.SubControls(0).Visible Then
+                    If ResultSegmentationPanel.SubControls.Count > 0 AndAlso ResultSegmentationPanel.SubControls(0).Visible Then
                         ResultSegmentationPanel.SubControls(0).Visible = False
                     End If
                 End If
@@ -127,7 +127,7 @@ Partial Public Class PowerWindow
 
                         If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             ErrorPanel = CType(MySender.Parent, SmartPanel)
-                            ErrorPanel.SubControls(0).Tag = MyData
+                            If ErrorPanel.SubControls.Count > 0 Then ErrorPanel.SubControls(0).Tag = MyData
 
                             If ErrorPanel.SubControls.Count > 0 AndAlso Not ErrorPanel.SubControls(0).Enabled Then
                                 ErrorPanel.SubControls(0).Enabled = True
@@ -164,7 +164,7 @@ Partial Public Class PowerWindow
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     DisplayPanel = CType(MySender.Parent, SmartPanel)
 
-                    If DisplayPanel.SubControls.Count > 0 And Not DisplayPanel.SubControls(0).Visible Then
+                    If DisplayPanel.SubControls.Count > 0 AndAlso Not DisplayPanel.SubControls(0).Visible Then
                         DisplayPanel.SubControls(0).Visible = True
                     End If
                 End If
@@ -185,7 +185,7 @@ Partial Public Class PowerWindow
                 If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                     SegmentationPanelTitle = CType(MySender.Parent, SmartPanel)
 
-                    If SegmentationPanelTitle.SubControls.Count > 0 And SegmentationPanelTitle.SubControls(0).Visible Then
+                    If SegmentationPanelTitle.SubControls.Count > 0 AndAlso SegmentationPanelTitle.SubControls(0).Visible Then
                         SegmentationPanelTitle.SubControls(0).Visible = False
                     End If
                 End If
