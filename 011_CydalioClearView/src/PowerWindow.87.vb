@@ -70,6 +70,10 @@ Partial Public Class PowerWindow
 
             MySegmentation.SegmentationType = SegmentationType
 
+            RTBSegTypeSimple.Pressed = MySegmentation.SegmentationType = Cydalio.Common.Analysis.SegmentationEnum.Simple
+            RTBSegTypeContribution.Pressed = MySegmentation.SegmentationType = Cydalio.Common.Analysis.SegmentationEnum.Contribution
+            RTBSegTypeMembers.Pressed = MySegmentation.SegmentationType = Cydalio.Common.Analysis.SegmentationEnum.Members
+
             ' The pivot table takes priority. The segmentation control is reset only when there is
             ' no pivot table.
             Select Case True
@@ -77,8 +81,8 @@ Partial Public Class PowerWindow
                     MyPivotTable = CType(Me.PivotTable, Cydalio.Win.OLAP.PivotTable)
 
                     ' A pivot table with no rows ends the method here, after the new type is
-                    ' stored. The level buttons, the explorer and the mode buttons are then left
-                    ' as they are.
+                    ' stored and the mode buttons are set. The level buttons and the explorer are
+                    ' then left as they are.
                     If MyPivotTable Is Nothing = True Then Exit Sub
                     If MyPivotTable.Rows Is Nothing = True Then Exit Sub
                     If MyPivotTable.Rows.Count <= 0 Then Exit Sub
