@@ -29,6 +29,7 @@ Partial Public Class PowerPanels
 		Dim lvarSelectedIcon As RibbonButton
 		Dim lvarIconState As SnapshotSimpleIcons
 		Dim lvarSelectedIconItem As RibbonItem
+		Dim lvarSelectedMeasure As RibbonButton
 
 		' The flag stays True for the whole rebuild, and every Return below sets it back to
 		' False first. Any new exit path must clear it too, or it stays raised after the
@@ -303,29 +304,35 @@ Partial Public Class PowerPanels
 			RTBSimpleMeasures.Items.Add(New RibbonSeparator)
 			' Measures list
 			RTBSimpleMeasures.Items.Add(RCBSimpleMeasures)
-			' The measure list is filled only during this first build. With no pivot table or
-			' no measures it stays empty and nothing is selected. Otherwise the first measure
-			' becomes the selection.
-			lvarButtonsFound = False
-			If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotData IsNot Nothing Then
-				lvarPivotMeasures = CType(Me.PivotTable.PivotData.PivotMeasures, PivotMeasures)
-				If lvarPivotMeasures IsNot Nothing AndAlso lvarPivotMeasures.Count > 0 Then
-					For Each lvarPivotMeasure In lvarPivotMeasures
-						' Selection Menu Option
-						lvarViewButton = New RibbonButton(CStr(lvarPivotMeasure.Name))
-						lvarViewButton.Tag = lvarPivotMeasure
-						RCBSimpleMeasures.Items.Add(lvarViewButton)
-						' Select the first measure
-						If Not lvarButtonsFound Then
-							lvarButtonsFound = True
-							RCBSimpleMeasures.SelectedItem = lvarViewButton
-						End If
-					Next
-				End If
-			End If
 			RGSnapshotView.Items.Add(RTBSimpleMeasures)
 			RGSnapshotView.Items.Add(RTBSimpleView)
 			RGSnapshotView.Visible = False
+		End If
+		' The measure list is refilled from the current pivot table on every call, and the
+		' selected measure stays selected when that table has a measure of the same name.
+		' With no pivot table or no measures it stays empty and nothing is selected.
+		' Otherwise the first measure becomes the selection.
+		lvarSelectedMeasure = TryCast(RCBSimpleMeasures.SelectedItem, RibbonButton)
+		RCBSimpleMeasures.Items.Clear()
+		lvarButtonsFound = False
+		If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.PivotData IsNot Nothing Then
+			lvarPivotMeasures = CType(Me.PivotTable.PivotData.PivotMeasures, PivotMeasures)
+			If lvarPivotMeasures IsNot Nothing AndAlso lvarPivotMeasures.Count > 0 Then
+				For Each lvarPivotMeasure In lvarPivotMeasures
+					' Selection Menu Option
+					lvarViewButton = New RibbonButton(CStr(lvarPivotMeasure.Name))
+					lvarViewButton.Tag = lvarPivotMeasure
+					RCBSimpleMeasures.Items.Add(lvarViewButton)
+					' Select the first measure
+					If Not lvarButtonsFound Then
+						lvarButtonsFound = True
+						RCBSimpleMeasures.SelectedItem = lvarViewButton
+					End If
+					If lvarSelectedMeasure IsNot Nothing AndAlso lvarSelectedMeasure.Text = lvarViewButton.Text Then
+						RCBSimpleMeasures.SelectedItem = lvarViewButton
+					End If
+				Next
+			End If
 		End If
 
 		' Everything is cleared before the setter type is read. A setter type outside the

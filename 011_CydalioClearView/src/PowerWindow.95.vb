@@ -362,12 +362,16 @@ Partial Public Class PowerWindow
             Me.RTBSimpleMeasures.Items.Add(New C1.Win.C1Ribbon.RibbonSeparator())
             Me.RTBSimpleMeasures.Items.Add(Me.RCBSimpleMeasures)
 
+        End If
+
+        oMenu = TryCast(Me.RCBSimpleMeasures.SelectedItem, C1.Win.C1Ribbon.RibbonButton)
+        Me.RCBSimpleMeasures.Items.Clear()
+
             blnFound = False
 
-            ' The measure list is filled only when this group is first built. Later calls skip
-            ' the whole block because the group is no longer empty, so the list keeps the
-            ' measures of the table that was current at that moment. With no table or no data
-            ' it stays empty.
+            ' The measure list is refilled on every call from the current table, keeping the
+            ' previous selection when a measure with the same caption exists. With no table or
+            ' no data it stays empty.
             If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.Data IsNot Nothing Then
 
                 oList = Me.PivotTable.Data.Measures
@@ -382,9 +386,13 @@ Partial Public Class PowerWindow
                         oOptionM.Tag = oMeasure
                         Me.RCBSimpleMeasures.Items.Add(oOptionM)
 
-                        ' The first measure becomes the selection. Later ones are only added.
+                        ' The first measure becomes the selection unless a later one matches
+                        ' the previous selection.
                         If Not blnFound Then
                             blnFound = True
+                            Me.RCBSimpleMeasures.SelectedItem = oOptionM
+                        End If
+                        If oMenu IsNot Nothing AndAlso oMenu.Text = oMeasure.Caption Then
                             Me.RCBSimpleMeasures.SelectedItem = oOptionM
                         End If
 
@@ -393,6 +401,8 @@ Partial Public Class PowerWindow
                 End If
 
             End If
+
+        If Me.RibbonGroupSnapshotView.Items.Count = 0 Then
 
             ' The measure toolbar is added before the view toolbar so it appears first in the
             ' group.
