@@ -472,6 +472,7 @@ Partial Public Class RSSource
          End If
 
       Catch ex As Exception
+         MessageBox.Show(ex.Message, "Unregister", MessageBoxButtons.OK, MessageBoxIcon.Error)
       End Try
 
    End Sub
@@ -652,6 +653,7 @@ Partial Public Class RSSource
          AddFolder(Me.SelectedNode, CType(MySubFolder, Cydalio.ReportingServices.ObjectModel.Folder))
 
       Catch ex As Exception
+         MessageBox.Show(ex.Message, "New Folder", MessageBoxButtons.OK, MessageBoxIcon.Error)
       End Try
 
    End Sub
@@ -727,8 +729,10 @@ Partial Public Class RSSource
          mvarSelectedNode = Nothing
 
       Catch ex As Exception
+         MessageBox.Show(ex.Message, "ReportServer Object", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
       Finally
+         MyServer.BatchHeaderValue = Nothing
          MyResult = Not MyDialog Is Nothing
          If MyResult Then
             MyDialog.Cursor = Cursors.Default
