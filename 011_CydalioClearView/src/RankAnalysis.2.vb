@@ -129,30 +129,30 @@ Partial Public Class RankAnalysis
             ' table on first access. Missing ones are skipped here and get coloured when they are
             ' built.
             If Me.mvarDistributionTable Is Nothing = False Then
-                ' This reads the getter, so the tables and grids receive the caller's scheme
-                ' rather than MyValue.
-                mvarDistributionTable.ColorSchema = Me.ColorSchema
+                ' This passes MyValue, so the tables and grids receive the same scheme
+                ' as the panels.
+                mvarDistributionTable.ColorSchema = MyValue
             End If
 
             If Me.mvarStatisticsTable Is Nothing = False Then
-                mvarStatisticsTable.ColorSchema = Me.ColorSchema
+                mvarStatisticsTable.ColorSchema = MyValue
             End If
 
             ' Grids should have the same color schema as the panel
             If Me.mvarTrendDataSourceGrid Is Nothing = False Then
-                IntegrateColorToFlexGrid(Me.mvarTrendDataSourceGrid, Me.ColorSchema)
+                IntegrateColorToFlexGrid(Me.mvarTrendDataSourceGrid, MyValue)
             End If
 
             If Me.mvarTrendRankSourceGrid Is Nothing = False Then
-                IntegrateColorToFlexGrid(Me.mvarTrendRankSourceGrid, Me.ColorSchema)
+                IntegrateColorToFlexGrid(Me.mvarTrendRankSourceGrid, MyValue)
             End If
 
             If Me.mvarRankDataSourceGrid Is Nothing = False Then
-                IntegrateColorToFlexGrid(Me.mvarRankDataSourceGrid, Me.ColorSchema)
+                IntegrateColorToFlexGrid(Me.mvarRankDataSourceGrid, MyValue)
             End If
 
             If Me.mvarRankDistibutionSourceGrid Is Nothing = False Then
-                IntegrateColorToFlexGrid(Me.mvarRankDistibutionSourceGrid, Me.ColorSchema)
+                IntegrateColorToFlexGrid(Me.mvarRankDistibutionSourceGrid, MyValue)
             End If
         End Set
     End Property
