@@ -165,9 +165,9 @@ Partial Public Class RankAnalysis
         ' The reset comes before the Nothing check, so passing Nothing clears the panels and
         ' leaves them empty.
         ResetCurrentMember()
-        If MyMember Is Nothing Then Exit Sub
+        If MyMember Is Nothing OrElse ActiveProductGroup Is Nothing Then Exit Sub
 
-        ' ActiveProductGroup must be set, and its Cube must be a Connectors.Olap.Cube, or the
+        ' The ActiveProductGroup Cube must be a Connectors.Olap.Cube, or the
         ' conversion throws. This call runs before any panel is filled.
         MyMember.PrepareCurrentMemberTrend(Me.RSData, CType(ActiveProductGroup.Cube, Cydalio.Connectors.Olap.Cube))
 
