@@ -93,6 +93,10 @@ Partial Public Class RepositorySource
                     Case myUserOrUserGroup.GetType() Is GetType(User)
                         MyReport.AddReportPermissionToUser(CType(myUserOrUserGroup, User), myError)
                 End Select
+                If Not myError Is Nothing Then
+                    MessageBox.Show(myError.Description, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    myError = Nothing
+                End If
             Next
         End If
     End Sub
