@@ -191,8 +191,12 @@ Partial Class SQLReportBuilder
             Me.SqlPanel.Caller = Me
 
         Catch ex As Exception
+            Me.ResultsPanel.Caller = Me
+            Me.SqlPanel.Caller = Me
 #If DEBUG Then
             BoxException(ex)
+#Else
+            MessageBox.Show(ex.Message, "PowerPanels", MessageBoxButtons.OK, MessageBoxIcon.Error)
 #End If
         End Try
         
