@@ -266,7 +266,7 @@ Partial Public Class SQLReportBuilder
         sheettypes = New ReportSheetTypes
         sheetType = New ReportSheetType("Sheet 1", Me.mvarSolutionFile.Solution)
         groupType = New ReportGroupType("Group 1")
-        paneltype = New ReportPanelType(QueryTypeEnum.Mdx, Me.ReportDocument, "Panel 1", QueryUsageMode.Undefined)
+        paneltype = New ReportPanelType(QueryTypeEnum.Sql, Me.ReportDocument, "Panel 1", QueryUsageMode.Undefined)
         groupType.Panels.Add(paneltype)
         sheetType.Groups.Add(groupType)
         sheettypes.Add(sheetType)
