@@ -33,7 +33,7 @@ Partial Public Class SegSimulationSource
 
         ' Only a switch from one loaded segmentation to another with a different name raises the
         ' reset notification. The first load, when mvarSegmentation is Nothing, never does.
-        If mvarSegmentation IsNot Nothing AndAlso Not MySegmentation.Name.Equals(mvarSegmentation.Name) Then
+        If mvarSegmentation IsNot Nothing AndAlso MySegmentation IsNot Nothing AndAlso Not MySegmentation.Name.Equals(mvarSegmentation.Name) Then
             bOK = True
         End If
 
