@@ -47,6 +47,7 @@ Partial Public Class SegmentationTableSource
             Me.Cols.Count = 5
             ' There is one header row plus one row per segment. Subtotal rows are inserted
             ' later by Subtotal.
+            Me.Subtotal(C1.Win.C1FlexGrid.AggregateEnum.Clear)
             Me.Rows.Count = MySegmentation.Segments.Count + 1
             Me.Cols.Fixed = 1
             Me.Rows.Fixed = 1
@@ -285,9 +286,11 @@ Partial Public Class SegmentationTableSource
 
                     ' Subtotal rows get their own copy of the header style with left-aligned
                     ' text.
-                    GeneralSubtotalStyle = Me.Styles.Add("SSubtotal1")
-                    GeneralSubtotalStyle.MergeWith(Me.Styles("FixedRowHeaderStyle"))
-                    GeneralSubtotalStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
+                    If Me.Styles("SSubtotal1") Is Nothing Then
+                        GeneralSubtotalStyle = Me.Styles.Add("SSubtotal1")
+                        GeneralSubtotalStyle.MergeWith(Me.Styles("FixedRowHeaderStyle"))
+                        GeneralSubtotalStyle.TextAlign = C1.Win.C1FlexGrid.TextAlignEnum.LeftCenter
+                    End If
 
 
                     ' Value and Percentage cells get the right-aligned numeric style. Every

@@ -24,6 +24,7 @@ Partial Public Class SegmentationTableSource
 
             Me.Cols.Count = 5
             ' Row 0 is the header, so list item k lands in row k + 1.
+            Me.Subtotal(AggregateEnum.Clear)
             Me.Rows.Count = MySegmentation.TableList.Count + 1
 
             Dim i, j As Integer

@@ -104,6 +104,7 @@ Partial Public Class SegmentationTableSource
 
                                     ' Row 0 is the header row, so the data row for the Cth
                                     ' cell is C + 1. For example, 12 cells give 13 rows.
+                                    .Subtotal(AggregateEnum.Clear)
                                     .Rows.Count = MySegmentation.DataTable.Count + 1
                                     .Cols.Fixed = 1
 
