@@ -225,7 +225,7 @@ Partial Public Class SegmentationTableSource
 
                     ' Subtotal rows get left-aligned header styling, while the Value and
                     ' Percentage cells use NumStyle so that they align right.
-                    SSubtotal0 = Me.Styles.Add("SSubtotal1")
+                    SSubtotal0 = If(Me.Styles("SSubtotal1"), Me.Styles.Add("SSubtotal1"))
                     SSubtotal0.Parent = Me.Styles("FixedRowHeaderStyle")
                     SSubtotal0.TextAlign = TextAlignEnum.LeftCenter
 

@@ -258,7 +258,7 @@ Partial Public Class SegmentationTableSource
                                                 End If
                                             End If
 
-                                            CellStyle = .Styles.Add("SSubtotal1")
+                                            CellStyle = If(.Styles("SSubtotal1"), .Styles.Add("SSubtotal1"))
                                             CellStyle.MergeWith(.Styles("FixedRowHeaderStyle"))
                                             CellStyle.TextAlign = TextAlignEnum.LeftCenter
 
