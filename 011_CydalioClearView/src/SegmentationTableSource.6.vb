@@ -7,11 +7,13 @@ Partial Public Class SegmentationTableSource
         Dim MyCS As C1.Win.C1FlexGrid.CellStyle = Nothing
         Dim blnRet As Boolean = False
         Dim blnFound As Boolean
+        Dim blnExisted As Boolean = False
 
         Try
 
             ' Any exception here leaves blnRet False instead of propagating.
-            MyCS = Me.Styles("CheckStyle")
+            blnExisted = Me.Styles("CheckStyle") IsNot Nothing
+            MyCS = Me.Styles.Add("CheckStyle")
             blnFound = MyCS.ParseString(MyParseString)
             If blnFound Then
                 blnRet = True
@@ -20,8 +22,8 @@ Partial Public Class SegmentationTableSource
         Catch ex As Exception
 
         End Try
-        ' blnFound now means the style was obtained, so it is removed even when parsing failed.
-        blnFound = MyCS IsNot Nothing
+        ' blnFound now means the style was created here, so it is removed even when parsing failed.
+        blnFound = MyCS IsNot Nothing AndAlso Not blnExisted
 
         If blnFound Then
             Me.Styles.Remove(MyCS)
