@@ -84,7 +84,7 @@ Partial Public Class SegmentationWindow
         If objProperty = CubeObjectsSourceEnum.PopupMenu Then
             ' Disable areas
             objRowsPresenter.Enabled = False
-            ' Stays disabled on the early returns below; only the final block turns it back on.
+            ' Stays disabled unless the filter menu below ends up offering an item.
             filterMeasureAreaSource.Enabled = False
             filterSource.Enabled = False
 
@@ -159,6 +159,8 @@ Partial Public Class SegmentationWindow
                                 ' the filter.
                                 objMenu.Tag = MyData
                                 MySender.MenuAddToFilter.DropDownItems.Add(objMenu)
+                                MySender.MenuAddToFilter.Enabled = True
+                                filterSource.Enabled = True
                                 Return
                             End If
 
