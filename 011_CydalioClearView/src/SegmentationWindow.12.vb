@@ -106,7 +106,7 @@ Partial Public Class SegmentationWindow
                 If mvarReportSheetType.ReportGroupTypes.Count > 0 Then
                     mvarReportGroupType = mvarReportSheetType.ReportGroupTypes(0)
 
-                    If mvarReportGroupType.ReportPanelTypes.Count >= 0 Then
+                    If mvarReportGroupType.ReportPanelTypes.Count > 0 Then
                         mvarReportPanelType = mvarReportGroupType.ReportPanelTypes(0)
                         mvarReportPanelType.Name = mvarSolutionFile.Name
                         mvarReportPanelType.Caption = Me.Segmentation.Caption
@@ -128,7 +128,7 @@ Partial Public Class SegmentationWindow
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
