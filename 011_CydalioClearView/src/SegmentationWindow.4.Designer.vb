@@ -461,7 +461,7 @@ Partial Class SegmentationWindow
         Me.SPRowData.GripDisplayStyle = Cydalio.Win.Controls.GripDisplayStyles.Dockers
         Me.SPRowData.GripFillColor = System.Drawing.Color.MidnightBlue
         Me.SPRowData.GripFillType = Cydalio.Win.Controls.GripFillTypes.GradientLeft
-        Me.SPRowData.HeaderSet = Nothing
+        Me.SPRowData.HeaderSet = Me.HeaderRow
         Me.SPRowData.HeaderStyle = Cydalio.Win.Controls.CPColorStyle.WindowsXP
         Me.SPRowData.Location = New System.Drawing.Point(0, 0)
         Me.SPRowData.LookAndFeelSchema = Cydalio.Win.Controls.CPLookAndFeel.WindowsXP
