@@ -168,12 +168,11 @@ Partial Public Class SegmentationWindow
             Select Case True
                 Case Me.PivotTable IsNot Nothing
                     pivot = Me.PivotTable
-                    If pivot Is Nothing Then Return
-                    If pivot.Measures Is Nothing Then Return
-                    ' A pivot without measures returns here, before the panel reload and the
-                    ' toggle resync below.
-                    If pivot.Measures.Count <= 0 Then Return
-                    pivot.ExecuteOperation(PivotTableOperations.ApplySegmentation, current)
+                    ' A pivot without measures skips the apply step; the panel reload and the
+                    ' toggle resync below still run.
+                    If pivot IsNot Nothing AndAlso pivot.Measures IsNot Nothing AndAlso pivot.Measures.Count > 0 Then
+                        pivot.ExecuteOperation(PivotTableOperations.ApplySegmentation, current)
+                    End If
                 Case Me.ActiveSegmentationControl IsNot Nothing
                     If Me.ActiveSegmentationControl IsNot Nothing Then
                         CType(Me.ActiveSegmentationControl, SegmentationControl).ResetSegmentation(current)
