@@ -28,8 +28,8 @@ Partial Public Class SegmentationWindow
 
             mvarFirstPass = True
 
-            ' Any exception skips the remaining steps silently. The buttons already set keep their
-            ' new state.
+            ' Any exception skips the remaining steps and is shown to the user. The buttons already
+            ' set keep their new state.
             Try
 
                 Me.RTBSegTypeSimple.Enabled = (MySegmentation IsNot Nothing)
@@ -178,6 +178,8 @@ Partial Public Class SegmentationWindow
                 End If
 
             Catch ex As Exception
+
+                System.Windows.Forms.MessageBox.Show(Me, ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
 
             End Try
 
