@@ -147,6 +147,7 @@ Partial Public Class SegmentationWindow
                 End If
             Else
                 If Me.MainTabControl.IsActiveTab(Me.SegmentationAnalysisGraphTab) Then
+                    If Me.SegmentationControl Is Nothing Then Exit Sub
                     xSegmentation = DirectCast(Me.SegmentationControl.CurrentSegmentation.Clone(), Segmentation)
                     ' Without a summary, the graph is not prepared and keeps what it showed
                     ' before.
@@ -182,6 +183,8 @@ Partial Public Class SegmentationWindow
                 End If
             Else
                 If Me.MainTabControl.IsActiveTab(Me.DrillDownAnalysisGraphTab) Then
+                    If Me.SegmentationControl Is Nothing Then Exit Sub
+                    If Me.SegmentationControl.GraphLevels.Count = 0 Then Exit Sub
                     xSegmentation = DirectCast(Me.SegmentationControl.CurrentSegmentation.Clone(), Segmentation)
                     Dim xSegmentationLevel As SegmentationLevel
                     ' The drill-down graph uses the deepest level, the last item of GraphLevels.
