@@ -64,12 +64,12 @@ Partial Public Class SegmentationWindow
 
   'center the form on the screen
 
-  Left = ((Screen.PrimaryScreen.WorkingArea.Width - Screen.PrimaryScreen.WorkingArea.X) \ 2) - _
+  Left = Screen.PrimaryScreen.WorkingArea.X + (Screen.PrimaryScreen.WorkingArea.Width \ 2) - _
          (Me.Width \ 2)
 
   ' Example: a working area 1920 x 1080 at X = 0, Y = 0 and an 800 x 600 form give Left = 960 -
   ' 400 = 560 and Top = 540 - 300 = 240.
-  Top = ((Screen.PrimaryScreen.WorkingArea.Height - Screen.PrimaryScreen.WorkingArea.Y) \ 2) - _
+  Top = Screen.PrimaryScreen.WorkingArea.Y + (Screen.PrimaryScreen.WorkingArea.Height \ 2) - _
         (Me.Height \ 2)
 
   Me.EnableThemes()
