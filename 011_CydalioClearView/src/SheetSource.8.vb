@@ -43,17 +43,17 @@ Partial Public Class SheetSource
     End Property
 
     ''' <summary>
-    ''' Setting this does nothing, not even storing the value, while the owner has no panel
-    ''' viewers. A schema set before any viewer exists is lost.
+    ''' Setting this only stores the value while the owner has no panel viewers; it is not
+    ''' pushed to any viewer then.
     ''' </summary>
     Overrides Property ColorSchema() As Common.Constants.ColorSchemaEnum
         Get
             Return OwnerDocument.mvarColorSchema
         End Get
         Set(ByVal Value As Common.Constants.ColorSchemaEnum)
-            If OwnerDocument.mvarSmartPanels Is Nothing OrElse OwnerDocument.mvarSmartPanels.Count <= 0 Then Exit Property
-
             OwnerDocument.mvarColorSchema = Value
+
+            If OwnerDocument.mvarSmartPanels Is Nothing OrElse OwnerDocument.mvarSmartPanels.Count <= 0 Then Exit Property
 
             Dim mySmartPanel As SmartPanel
             Dim myColorSchemaType As Type
@@ -212,7 +212,7 @@ Partial Public Class SheetSource
 
         Do While Not myAsyncExecuteSmartPanel.IsCompleted
             Application.DoEvents()
-            myAsyncExecuteSmartPanel.AsyncWaitHandle.WaitOne(-1, False)
+            myAsyncExecuteSmartPanel.AsyncWaitHandle.WaitOne(0, False)
         Loop
 
         Me.RaiseDocumentEvent(CVDocumentEvents.SmartPanelExecuted, Nothing)
