@@ -167,7 +167,7 @@ Partial Public Class SheetSource
                 ' is never sent before it.
                 Do While Not MyAsyncResult.IsCompleted
                     Application.DoEvents()
-                    MyAsyncResult.AsyncWaitHandle.WaitOne(-1, False)
+                    MyAsyncResult.AsyncWaitHandle.WaitOne(0, False)
                 Loop
 
                 OnRaiseCurrentEvent(CVDocumentEvents.EndUpdate, Nothing)
