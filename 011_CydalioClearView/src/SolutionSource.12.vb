@@ -210,8 +210,8 @@ Partial Public Class SolutionSource
                 If mvarPPCopyObject.Operation = PPCopyObject.OperationEnum.Cut AndAlso String.Equals(New IO.DirectoryInfo(oTargetFolder.DisplayLocation).FullName, _
                     IO.Path.GetDirectoryName(If(TypeOf mvarPPCopyObject.Tag Is SolutionFile, CType(mvarPPCopyObject.Tag, SolutionFile).FullName, CType(mvarPPCopyObject.Tag, SolutionFolder).DisplayLocation)), StringComparison.OrdinalIgnoreCase) Then Exit Sub
 
-                ' An exception from AddItem or node creation is caught here, and no message is
-                ' shown.
+                ' An exception from AddItem or node creation is caught here and reported in a
+                ' message box.
                 Try
                     Select Case True
                         Case mvarPPCopyObject.Tag.GetType() Is GetType(SolutionFolder)
@@ -267,7 +267,7 @@ Partial Public Class SolutionSource
                     End Select
 
                 Catch ex As Exception
-
+                    MessageBox.Show(Me, ex.Message, "Error pasting item", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
             ' Pasting onto a file does nothing.
