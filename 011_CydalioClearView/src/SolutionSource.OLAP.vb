@@ -69,7 +69,7 @@ Partial Public Class SolutionSource
             End If
 
         Finally
-            If Not selectDataSource Is Nothing Then selectDataSource.Close()
+            If Not selectDataSource Is Nothing Then selectDataSource.Close() : selectDataSource.Dispose()
         End Try
 
         If selectedSource Is Nothing Then
@@ -107,7 +107,7 @@ Partial Public Class SolutionSource
             End If
 
         Finally
-            If Not segmentation Is Nothing Then segmentation.Close()
+            If Not segmentation Is Nothing Then segmentation.Close() : segmentation.Dispose()
         End Try
 
         If segmentationData Is Nothing Then
@@ -211,7 +211,7 @@ Partial Public Class SolutionSource
                     End If
 
                 Finally
-                    If Not selectDataSource Is Nothing Then selectDataSource.Close()
+                    If Not selectDataSource Is Nothing Then selectDataSource.Close() : selectDataSource.Dispose()
                 End Try
 
             Else
@@ -235,7 +235,7 @@ Partial Public Class SolutionSource
                     End If
 
                 Finally
-                    If Not selectDataSource Is Nothing Then selectDataSource.Close()
+                    If Not selectDataSource Is Nothing Then selectDataSource.Close() : selectDataSource.Dispose()
                 End Try
 
             End If
