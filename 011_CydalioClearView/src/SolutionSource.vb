@@ -153,10 +153,7 @@ Partial Public Class SolutionSource
                 End If
 
                 NewNode.StateImageIndex = 23
-
-                If ExpandDefault Then
-                    NewNode.SelectedImageIndex = 23
-                End If
+                NewNode.SelectedImageIndex = 23
 
             Loop
 
