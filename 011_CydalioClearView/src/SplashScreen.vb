@@ -73,7 +73,10 @@ Public Class SplashScreen
 
     Public Sub Close()
         'hide the splash form and wait for the thread to terminate
-        mvarSplashForm.HideSplash = True
+        Do While mvarSplashForm Is Nothing AndAlso mvarWorkerThread.IsAlive
+            Threading.Thread.Sleep(10)
+        Loop
+        If mvarSplashForm IsNot Nothing Then mvarSplashForm.HideSplash = True
         ' Blocks the caller until the splash thread's message loop has exited.
         mvarWorkerThread.Join()
     End Sub
