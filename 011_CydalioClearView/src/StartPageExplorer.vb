@@ -89,10 +89,14 @@ Public Class StartPageExplorer
 
             ' Verify the data file can be read
             Dim objError As ErrorInfo.ApplicationError = Nothing
-            ' Any exception raised while building, writing or reading back the file is caught
-            ' below and discarded, so the caller sees no failure.
+            ' Any exception raised while building, writing or reading back the file is passed
+            ' on to the caller.
             Dim strXml As String = XMLHelper.ReadFile(mvarConfigFile, objError)
+            If objError IsNot Nothing OrElse String.IsNullOrEmpty(strXml) Then
+                Throw New IOException("The configuration file could not be read back: " & mvarConfigFile)
+            End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
