@@ -48,6 +48,7 @@ Public Class CatalogItems
                 Return MyBase.IndexOf(CatalogItem)
             End If
         Next
+        Return -1
     End Function
 
     Public Overrides Sub Remove(ByVal obj As Object)
