@@ -193,8 +193,7 @@ Namespace ObjectModel
             ' return them unchanged, even if RDL has been replaced through the setter.
             If mvarReportDataSources.Count = 0 Then
 
-                ' Any exception ends the loop silently, and the entries added so far are still
-                ' returned.
+                ' Any exception discards the entries added so far and is passed to the caller.
                 Try
 
                     If Me.RDL Is Nothing Then
@@ -226,11 +225,10 @@ Namespace ObjectModel
                         Dim ThisDataSourceDefinition As DataSourceDefinition = Nothing
                         Dim DataSourceName As String = ""
 
-                        ' A shared source is matched by the text of its DataSourceReference
-                        ' element, and an embedded one by its Name attribute. Both are compared
-                        ' against the server entry's Name.
+                        ' Shared and embedded sources are both matched by their Name attribute,
+                        ' which is compared against the server entry's Name.
                         If IsSharedDataSource(MyDataSourceNode) Then
-                            DataSourceName = MyDataSourceNode("DataSourceReference").InnerText
+                            DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
                         Else
                             DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
                         End If
@@ -267,7 +265,8 @@ Namespace ObjectModel
                     Next
 
                 Catch ex As Exception
-
+                    mvarReportDataSources = Nothing
+                    Throw
                 End Try
 
             End If
@@ -283,7 +282,7 @@ Namespace ObjectModel
             End If
 
             ' As with data sources, the collection is filled only while empty, and the entries
-            ' added before an exception are kept.
+            ' added before an exception are discarded.
             If mvarReportDataSets.Count = 0 Then
 
                 Try
@@ -314,7 +313,8 @@ Namespace ObjectModel
                     Next
 
                 Catch ex As Exception
-
+                    mvarReportDataSets = Nothing
+                    Throw
                 End Try
 
             End If
@@ -359,7 +359,8 @@ Namespace ObjectModel
                     Next
 
                 Catch ex As Exception
-
+                    mvarReportParameters = Nothing
+                    Throw
                 End Try
 
             End If
