@@ -165,8 +165,8 @@ Namespace ObjectModel
 
 					Select Case x.ToUpper
 						Case "Select".ToUpper
-							If nCurrentNode.ChildNodes Is Nothing Then Exit Sub
-							If nCurrentNode.ChildNodes.Count <= 0 Then Exit Sub
+							If nCurrentNode.ChildNodes Is Nothing Then Continue For
+							If nCurrentNode.ChildNodes.Count <= 0 Then Continue For
 
 							ExtractSelect(nCurrentNode)
 
@@ -230,8 +230,8 @@ Namespace ObjectModel
 							mvarQueryStatement = nCurrentNode.InnerText
 
 						Case "ParameterDefinitions".ToUpper
-							If nCurrentNode.ChildNodes Is Nothing Then Exit Sub
-							If nCurrentNode.ChildNodes.Count <= 0 Then Exit Sub
+							If nCurrentNode.ChildNodes Is Nothing Then Continue For
+							If nCurrentNode.ChildNodes.Count <= 0 Then Continue For
 
 							' Extract the elements
 							ExtractParameterDefinition(nCurrentNode)
