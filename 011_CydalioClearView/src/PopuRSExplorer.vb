@@ -416,7 +416,12 @@ Public Class PopuRSExplorer
     If Not (mvarNode.GetNodeCount(False) = 1) Or Not (mvarNode.Nodes.Item(0).Text = DUMMY_NODE_CAPTION) Then Exit Sub
 
     mvarNode.Nodes.Clear()
-    Me.AddFolders(mvarNode)
+    Try
+      Me.AddFolders(mvarNode)
+    Catch e1 As Exception
+      Me.Cursor = System.Windows.Forms.Cursors.Default
+      MessageBox.Show(e1.Message, e1.Source)
+    End Try
 
   End Sub
   Private Sub OnTreeViewAfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewControl.AfterExpand

@@ -55,6 +55,8 @@ Partial Public Class RSSource
                   MyParentNode.Nodes.Add(MyNode)
             End Select
          Next
+      Catch ex As Exception
+         MessageBox.Show(ex.Message, ex.Source, MessageBoxButtons.OK, MessageBoxIcon.Error)
       Finally
          Me.Cursor = Cursors.Default
       End Try

@@ -761,7 +761,11 @@ Partial Public Class RSSource
          Case Me.SelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.ReportServer)
             MyServer = CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.ReportServer)
 
-            MyResult = Not MyServer.CatalogItems Is Nothing AndAlso MyServer.CatalogItems.Count > 0
+            Try
+               MyResult = Not MyServer.CatalogItems Is Nothing AndAlso MyServer.CatalogItems.Count > 0
+            Catch ex As Exception
+               MyResult = False
+            End Try
             If MyResult Then
                MyServer.CatalogItems.Clear()
             End If
@@ -776,7 +780,11 @@ Partial Public Class RSSource
          Case Me.SelectedNode.Tag.GetType Is GetType(Cydalio.ReportingServices.ObjectModel.Folder)
             MyFolder = CType(Me.SelectedNode.Tag, Cydalio.ReportingServices.ObjectModel.Folder)
 
-            MyResult = Not MyFolder.CatalogItems Is Nothing AndAlso MyFolder.CatalogItems.Count > 0
+            Try
+               MyResult = Not MyFolder.CatalogItems Is Nothing AndAlso MyFolder.CatalogItems.Count > 0
+            Catch ex As Exception
+               MyResult = False
+            End Try
             If MyResult Then
                MyFolder.CatalogItems.Clear()
             End If

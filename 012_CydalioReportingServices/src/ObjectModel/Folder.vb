@@ -25,8 +25,8 @@ Public Class Folder
                 mvarCatalogItems = New CatalogItems
                 mvarCatalogItems.Parent = Me
             End If
-            ' Server errors are swallowed. Children added before the error stay, and the nonzero
-            ' count then stops further loading.
+            ' Server errors are passed to the caller. Children added before the error stay, and
+            ' the nonzero count then stops further loading.
             Try
                 ' Loads only while empty, so an empty folder or a failed call queries again on
                 ' each access.
@@ -62,6 +62,7 @@ Public Class Folder
                     End With
                 End If
             Catch ex As Exception
+                Throw
             End Try
             CatalogItems = mvarCatalogItems
         End Get

@@ -164,7 +164,7 @@ Namespace ObjectModel
                     End If
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 Return mvarCatalogItems
@@ -227,8 +227,8 @@ Namespace ObjectModel
         End Function
 
         ''' <summary>
-        ''' A new collection is built on every call and nothing is cached. On failure the result is
-        ''' empty or partial, never Nothing.
+        ''' A new collection is built on every call and nothing is cached. On failure the exception
+        ''' is passed to the caller.
         ''' </summary>
         Public Function GetCatalogItemsByPath(ByVal MyPath As String) As CatalogItems
 
@@ -271,7 +271,7 @@ Namespace ObjectModel
                 Next
 
             Catch ex As Exception
-
+                Throw
             End Try
 
             Return mycatalogitems
