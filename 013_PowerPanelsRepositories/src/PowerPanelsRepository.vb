@@ -504,6 +504,7 @@ Public Class PowerPanelsRepository
                         End If
                     End If
                 Catch ex As Exception
+                    mvarReportGroups.Clear()
                 End Try
             End If
             Return mvarReportGroups

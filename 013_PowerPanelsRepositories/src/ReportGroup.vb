@@ -72,8 +72,8 @@ Partial Public Class ReportGroup
                 Try
                     ' A group with no subgroups stays empty, so every access runs
                     ' SelectChildReportGroups again. Any exception ends the load without a
-                    ' trace; rows added before it stay, and because the collection is then not
-                    ' empty, they are not reloaded until Refresh.
+                    ' trace and clears the rows added before it, so the next access loads
+                    ' them again.
                     Dim MyParams As New List(Of PPParameter)
                     MyParams.Add(New PPParameter("@callerGUID", SqlDbType.UniqueIdentifier, 16, ParameterDirection.Input, Me.UserGUID))
                     MyParams.Add(New PPParameter("@parentGUID", SqlDbType.UniqueIdentifier, 16, ParameterDirection.Input, mvarObjectGUID))
@@ -94,6 +94,7 @@ Partial Public Class ReportGroup
                         Next
                     End If
                 Catch ex As Exception
+                    mvarReportGroups.Clear()
                 End Try
             End If
             Return mvarReportGroups
@@ -129,6 +130,7 @@ Partial Public Class ReportGroup
                         Next
                     End If
                 Catch ex As Exception
+                    mvarReports.Clear()
                 End Try
             End If
             Return mvarReports
@@ -173,7 +175,7 @@ Partial Public Class ReportGroup
                         ' Reports read only now already hold the new one: that one is returned.
                         Dim MyLoaded As Report = Me.Reports.FirstOrDefault(Function(r) r.ObjectGUID.Equals(Entity.ObjectGUID))
                         If MyLoaded IsNot Nothing Then Return MyLoaded
-                        Me.Reports.Add(Entity)
+                        If Not mvarReports Is Nothing AndAlso mvarReports.Count > 0 Then Me.Reports.Add(Entity)
                         ' Only the first returned row is used; the method returns as soon as
                         ' that row is added to Reports.
                         Return Entity
@@ -224,7 +226,7 @@ Partial Public Class ReportGroup
                         ' Child groups read only now already hold the new one: that one is returned.
                         Dim MyLoaded As ReportGroup = Me.ReportGroups.FirstOrDefault(Function(g) g.ObjectGUID.Equals(Entity.ObjectGUID))
                         If MyLoaded IsNot Nothing Then Return MyLoaded
-                        Me.ReportGroups.Add(Entity)
+                        If Not mvarReportGroups Is Nothing AndAlso mvarReportGroups.Count > 0 Then Me.ReportGroups.Add(Entity)
                         Return Entity
                     Next
                 End If
