@@ -135,8 +135,8 @@ Public Class PowerPanelsRepository
                     Return mvarServerGroups
                 End If
 
-                ' Errors are swallowed. The caller gets whatever rows were added before the
-                ' failure, possibly none.
+                ' Errors are swallowed and clear the rows added before the failure, so the
+                ' next read queries again.
                 Try
                     Dim mvarParams As New List(Of PPParameter)
                     mvarParams.Add(New PPParameter("@callerGUID", SqlDbType.UniqueIdentifier, 16, ParameterDirection.Input, UserGUID))
@@ -164,6 +164,7 @@ Public Class PowerPanelsRepository
                         End If
                     End If
                 Catch ex As Exception
+                    mvarServerGroups.Clear()
                 End Try
             End If
             Return mvarServerGroups

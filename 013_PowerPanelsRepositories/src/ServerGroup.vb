@@ -49,8 +49,8 @@ Public NotInheritable Class ServerGroup
             ' Without authentication the empty list is returned and nothing is queried.
             If Not Repository.Authenticated Then Return mvarOlapServers
 
-            ' Any exception is swallowed. The list keeps the rows added before the failure,
-            ' and later reads return that partial list if it is non-empty.
+            ' Any exception is swallowed and clears the rows added before the failure, so
+            ' a later read queries again.
             Try
                 Dim Parameters As List(Of PPParameter)
 
@@ -81,7 +81,7 @@ Public NotInheritable Class ServerGroup
                 End If
 
             Catch ex As Exception
-
+                mvarOlapServers.Clear()
             End Try
 
             Return mvarOlapServers
@@ -131,7 +131,7 @@ Public NotInheritable Class ServerGroup
                 End If
 
             Catch ex As Exception
-
+                mvarSqlServers.Clear()
             End Try
 
             Return mvarSqlServers
