@@ -234,6 +234,7 @@ Public Class User
 
             ' Success is judged only by a return with no LastError.
             If objReturn IsNot Nothing AndAlso objReturn.LastError Is Nothing Then
+                mvarLogonName = MyNewName
                 Return True
             End If
 
