@@ -265,6 +265,7 @@ Public Class PowerPanelsRepository
                     End If
 
                 Catch ex As Exception
+                    mvarUserGroups.Clear()
                 End Try
                 Return mvarUserGroups
 

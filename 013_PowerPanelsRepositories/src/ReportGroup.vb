@@ -249,6 +249,7 @@ Partial Public Class ReportGroup
             MyParams.Add(New PPParameter("@success", SqlDbType.Bit, 1, ParameterDirection.Output, 0))
             Dim MyReturn As PPReturn = CType(CType(MyBase.Repository, PowerPanelsRepository).Server, CPServer).ExecuteNonQuery("RenameReportGroup", MyParams)
             If Not MyReturn Is Nothing AndAlso MyReturn.LastError Is Nothing Then
+                Me.ObjectName = MyNewName
                 Return True
             Else
                 If Not MyReturn Is Nothing AndAlso Not MyReturn.LastError Is Nothing Then

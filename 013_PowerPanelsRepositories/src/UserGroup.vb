@@ -167,7 +167,7 @@ Public Class UserGroup
                         End With
                     End With
                 Catch ex As Exception
-
+                    mvarUsers.Clear()
                 End Try
             End If
 
@@ -213,6 +213,7 @@ Public Class UserGroup
 
             Dim blnExecuted As Boolean = objReturn IsNot Nothing AndAlso objReturn.LastError Is Nothing
             If blnExecuted Then
+                mvarGroupName = MyNewName
                 Return True
             ElseIf objReturn IsNot Nothing AndAlso objReturn.LastError IsNot Nothing Then
                 MyError = CType(objReturn.LastError, ErrorInfo.ApplicationError)
