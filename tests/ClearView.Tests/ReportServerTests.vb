@@ -145,6 +145,14 @@ Public Class ReportServerTests
     End Sub
 
     <Fact>
+    Public Sub ConnectToAServerThatDoesNotAnswerShowsItsError()
+        mvarWindow.Show()
+        Register("http://localhost:1/ReportServer")
+        ClickMenu(Node(mvarServerName), "MenuConnect", Sub(F) Answer(F, "OK"))
+        Assert.Empty(Node(mvarServerName).Nodes)
+    End Sub
+
+    <Fact>
     Public Sub ConnectListsTheCatalogueAndAFolderIsMadeAndDeletedOnTheServer()
         RegisterAndConnect()
         Assert.IsType(Of OM.Folder)(Node(mvarServerName, "Sales").Tag)
