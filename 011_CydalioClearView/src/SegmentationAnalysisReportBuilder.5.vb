@@ -49,6 +49,7 @@ Partial Public Class SegmentationAnalysisReportBuilder
             MyReportPanel.ReportPanelType = MyReportPanelType
 
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(Me, ex.Message)
         End Try
 
     End Sub
