@@ -80,4 +80,25 @@ Public Class SnapshotRibbonTests
         Assert.Equal(MyFell.Select(Function(i) mvarCurrent(i)).ToArray(), Enumerable.Range(1, MyFell.Length).Select(Function(r) CDbl(MyGrid.GetDataDisplay(r, 2))).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub TheDisplayButtonListsTheCellsOfTheCurrentTableAfterAnotherReport()
+        Dim MySource As DataSource = SampleSource()
+        ExecuteReport(MySource, New PivotData(MySource.Cube, Query.Replace("Quantity", "Sales Amount").Replace("YEAR", "2023")))
+        Wait(Function() mvarWindow.PivotTable IsNot Nothing AndAlso mvarWindow.PivotTable.Rows.Count > 2)
+        Dim MyFirstTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
+        CompareTwoYears()
+        Assert.NotSame(MyFirstTable, mvarTable)
+        Dim MyBars As List(Of C1.Win.C1Ribbon.RibbonToolBar) = mvarGroups.Single(Function(g) g.Name = "RGSnapshotView").Items.OfType(Of C1.Win.C1Ribbon.RibbonToolBar)().ToList()
+        Dim MyView As C1.Win.C1Ribbon.RibbonToolBar = MyBars.Single(Function(b) b.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Any())
+        Pick(MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(), "Negative values")
+
+        MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Single().PerformClick()
+
+        Dim MyFell As Integer() = Enumerable.Range(0, mvarRows.Length).Where(Function(i) CDbl(mvarTable.GetCellValue(mvarRows(i), mvarColumn)) < mvarCurrent(i)).ToArray()
+        Dim MyGrid As Cydalio.Win.OLAP.PowerPanelsGrid = mvarWindow.SnapshotExplorer.SimpleGrid
+        Assert.NotEmpty(MyFell)
+        Assert.Equal(MyFell.Length + 1, MyGrid.Rows.Count)
+        Assert.Equal(MyFell.Select(Function(i) mvarCurrent(i)).ToArray(), Enumerable.Range(1, MyFell.Length).Select(Function(r) CDbl(MyGrid.GetDataDisplay(r, 2))).ToArray())
+    End Sub
+
 End Class
