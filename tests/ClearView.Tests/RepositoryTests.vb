@@ -81,11 +81,11 @@ Public Class RepositoryTests
         Return Explorer.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "Repository " & mvarName)
     End Function
 
-    ' A right click on the node, then the click of its menu item.
+    ' A right click on the node, then the click of its menu item (the explorer's, or the administration window's users).
     Private Sub MenuClick(ByVal MyNode As TreeNode, ByVal MyText As String)
-        Explorer.GetType.GetMethod("Me_NodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Explorer,
-            New Object() {Explorer, New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Right, 1, 1, 1)})
-        CType(Member(Explorer, "PopupMenu"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(i) i.Text.StartsWith(MyText)).PerformClick()
+        MyNode.TreeView.GetType.GetMethod("Me_NodeMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyNode.TreeView,
+            New Object() {MyNode.TreeView, New TreeNodeMouseClickEventArgs(MyNode, MouseButtons.Right, 1, 1, 1)})
+        CType(Member(MyNode.TreeView, "PopupMenu"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(i) i.Text.StartsWith(MyText)).PerformClick()
     End Sub
 
     Private Sub NewGroup(ByVal MyNode As TreeNode, ByVal MyGroupName As String)
@@ -285,6 +285,46 @@ Public Class RepositoryTests
         MenuClick(MyServer, "Settings")
 
         Dim MyGroup As TreeNode = MyUsers.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Analysts " & mvarName)
+        Assert.Equal("jane" & mvarName, MyGroup.Nodes.Cast(Of TreeNode).Single().Text)
+    End Sub
+
+    ''' <summary>
+    ''' Issue 85: a user group renamed in the administration window takes a new user (the group kept its old name, which
+    ''' AddUser sent, so no user was added and the dialog stayed open).
+    ''' </summary>
+    <Fact>
+    Public Sub TheAdministrationWindowAddsAUserToARenamedUserGroup()
+        Dim MyServer As TreeNode = Connect("PowerPanels1")
+        Dim MyGroup As TreeNode = Nothing
+        OnDialog("RepositoryAdminWindow", Sub(w)
+                                               Dim MyUsers As TreeView = CType(Member(w, "RepositoryUsersSource"), TreeView)
+                                               OnDialog("FormRepositoryUserGroup", Sub(f)
+                                                                                        Member(f, "txtDisplayName").Text = "Analysts " & mvarName
+                                                                                        Member(f, "ButtonOK").PerformClick()
+                                                                                    End Sub)
+                                               w.BeginInvoke(Sub()
+                                                                 Member(w, "RBNewUsergroup").PerformClick()
+                                                                 MyGroup = MyUsers.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Analysts " & mvarName)
+                                                                 MenuClick(MyGroup, "Rename")
+                                                                 MyUsers.GetType.GetMethod("Me_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyUsers,
+                                                                     New Object() {MyUsers, New NodeLabelEditEventArgs(MyGroup, "Renamed " & mvarName)})
+                                                                 OnDialog("FormRepositoryUser", Sub(u)
+                                                                                                    Member(u, "ChkAD").Checked = False
+                                                                                                    Member(u, "txtName").Text = "jane" & mvarName
+                                                                                                    Member(u, "txtGuestName").Text = "jane" & mvarName
+                                                                                                    Member(u, "txtGuestPassword").Text = "secret"
+                                                                                                    u.BeginInvoke(Sub()
+                                                                                                                      Member(u, "ButtonOK").PerformClick()
+                                                                                                                      ' Refused, the dialog stays open: the user cancels.
+                                                                                                                      If u.Visible Then Member(u, "ButtonCancel").PerformClick()
+                                                                                                                  End Sub)
+                                                                                                End Sub)
+                                                                 MenuClick(MyGroup, "New User")
+                                                                 w.Close()
+                                                             End Sub)
+                                           End Sub)
+        MenuClick(MyServer, "Settings")
+
         Assert.Equal("jane" & mvarName, MyGroup.Nodes.Cast(Of TreeNode).Single().Text)
     End Sub
 
