@@ -154,35 +154,6 @@ Namespace ObjectModel
 
 #Region " Public Functions "
 
-        ''' <summary>
-        ''' Returns True when a DataSourceReference child exists. Any exception while checking
-        ''' counts as not shared.
-        ''' </summary>
-        Private Function IsSharedDataSource(ByVal MyDataSourceNode As XmlNode) As Boolean
-
-            Try
-
-                Dim DataSourceReferenceNode As XmlNode = MyDataSourceNode("DataSourceReference")
-                Dim ExistsDataSourceReferenceElement As Boolean
-                If DataSourceReferenceNode Is Nothing Then
-                    ExistsDataSourceReferenceElement = False
-                Else
-                    ExistsDataSourceReferenceElement = True
-                End If
-                If ExistsDataSourceReferenceElement Then
-                    Return True
-                Else
-                    Return False
-                End If
-
-            Catch ex As Exception
-
-                Return False
-
-            End Try
-
-        End Function
-
         Public Function GetReportDataSources() As ReportDataSources
 
             If mvarReportDataSources Is Nothing Then
@@ -227,11 +198,7 @@ Namespace ObjectModel
 
                         ' Shared and embedded sources are both matched by their Name attribute,
                         ' which is compared against the server entry's Name.
-                        If IsSharedDataSource(MyDataSourceNode) Then
-                            DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
-                        Else
-                            DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
-                        End If
+                        DataSourceName = MyDataSourceNode.Attributes("Name").InnerText
 
                         For Each ThisDataSource As ReportingServices2005.DataSource In MyDataSources
                             If ThisDataSource.Name.ToUpper().Equals(DataSourceName.ToUpper()) Then
