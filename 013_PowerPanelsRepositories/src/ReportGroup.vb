@@ -176,8 +176,8 @@ Partial Public Class ReportGroup
                         Dim MyLoaded As Report = Me.Reports.FirstOrDefault(Function(r) r.ObjectGUID.Equals(Entity.ObjectGUID))
                         If MyLoaded IsNot Nothing Then Return MyLoaded
                         If Not mvarReports Is Nothing AndAlso mvarReports.Count > 0 Then Me.Reports.Add(Entity)
-                        ' Only the first returned row is used; the method returns as soon as
-                        ' that row is added to Reports.
+                        ' Only the first returned row is used. It joins Reports only when a read
+                        ' has filled them (a failed read leaves them empty), and is returned.
                         Return Entity
                     Next
                 End If
