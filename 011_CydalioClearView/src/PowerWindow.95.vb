@@ -367,40 +367,40 @@ Partial Public Class PowerWindow
         oMenu = TryCast(Me.RCBSimpleMeasures.SelectedItem, C1.Win.C1Ribbon.RibbonButton)
         Me.RCBSimpleMeasures.Items.Clear()
 
-            blnFound = False
+        blnFound = False
 
-            ' The measure list is refilled on every call from the current table, keeping the
-            ' previous selection when a measure with the same caption exists. With no table or
-            ' no data it stays empty.
-            If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.Data IsNot Nothing Then
+        ' The measure list is refilled on every call from the current table, keeping the
+        ' previous selection when a measure with the same caption exists. With no table or
+        ' no data it stays empty.
+        If Me.PivotTable IsNot Nothing AndAlso Me.PivotTable.Data IsNot Nothing Then
 
-                oList = Me.PivotTable.Data.Measures
+            oList = Me.PivotTable.Data.Measures
 
-                If oList IsNot Nothing AndAlso oList.Count > 0 Then
+            If oList IsNot Nothing AndAlso oList.Count > 0 Then
 
-                    For Each oMeasure In oList
+                For Each oMeasure In oList
 
-                        oOptionM = New C1.Win.C1Ribbon.RibbonButton(oMeasure.Caption)
-                        ' The Tag holds the PivotMeasure object itself rather than its
-                        ' caption.
-                        oOptionM.Tag = oMeasure
-                        Me.RCBSimpleMeasures.Items.Add(oOptionM)
+                    oOptionM = New C1.Win.C1Ribbon.RibbonButton(oMeasure.Caption)
+                    ' The Tag holds the PivotMeasure object itself rather than its
+                    ' caption.
+                    oOptionM.Tag = oMeasure
+                    Me.RCBSimpleMeasures.Items.Add(oOptionM)
 
-                        ' The first measure becomes the selection unless a later one matches
-                        ' the previous selection.
-                        If Not blnFound Then
-                            blnFound = True
-                            Me.RCBSimpleMeasures.SelectedItem = oOptionM
-                        End If
-                        If oMenu IsNot Nothing AndAlso oMenu.Text = oMeasure.Caption Then
-                            Me.RCBSimpleMeasures.SelectedItem = oOptionM
-                        End If
+                    ' The first measure becomes the selection unless a later one matches
+                    ' the previous selection.
+                    If Not blnFound Then
+                        blnFound = True
+                        Me.RCBSimpleMeasures.SelectedItem = oOptionM
+                    End If
+                    If oMenu IsNot Nothing AndAlso oMenu.Text = oMeasure.Caption Then
+                        Me.RCBSimpleMeasures.SelectedItem = oOptionM
+                    End If
 
-                    Next
-
-                End If
+                Next
 
             End If
+
+        End If
 
         If Me.RibbonGroupSnapshotView.Items.Count = 0 Then
 

@@ -719,10 +719,6 @@ Partial Public Class RSSource
          MyServer.DeleteItem(MyItemName)
          MyServer.ExecuteBatch()
 
-         ' The header is cleared so that later calls on this shared server object are not added
-         ' to the finished batch.
-         MyServer.BatchHeaderValue = Nothing
-
          ' The node is removed only when the batch ran without an exception. On failure the
          ' tree keeps the item.
          Me.SelectedNode.Remove()
@@ -732,6 +728,8 @@ Partial Public Class RSSource
          MessageBox.Show(ex.Message, "ReportServer Object", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
       Finally
+         ' The header is cleared so that later calls on this shared server object are not added
+         ' to the finished or failed batch.
          MyServer.BatchHeaderValue = Nothing
          MyResult = Not MyDialog Is Nothing
          If MyResult Then
