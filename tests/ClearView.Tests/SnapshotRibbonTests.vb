@@ -67,9 +67,14 @@ Public Class SnapshotRibbonTests
     <Fact>
     Public Sub TheDisplayButtonListsTheCellsThatFellInTheSnapshotExplorer()
         CompareTwoYears()
+        DisplayListsTheCellsThatFell()
+    End Sub
+
+    ' The snapshot view's Display button, with "Negative values" picked, lists the cells that fell below the snapshot.
+    Private Sub DisplayListsTheCellsThatFell()
         Dim MyBars As List(Of C1.Win.C1Ribbon.RibbonToolBar) = mvarGroups.Single(Function(g) g.Name = "RGSnapshotView").Items.OfType(Of C1.Win.C1Ribbon.RibbonToolBar)().ToList()
         Dim MyView As C1.Win.C1Ribbon.RibbonToolBar = MyBars.Single(Function(b) b.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Any())
-        MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single().SelectedItem = MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single().Items.Cast(Of C1.Win.C1Ribbon.RibbonItem)().Single(Function(i) i.Text = "Negative values")
+        Pick(MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(), "Negative values")
 
         MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Single().PerformClick()
 
@@ -88,17 +93,7 @@ Public Class SnapshotRibbonTests
         Dim MyFirstTable As Cydalio.Win.OLAP.PivotTable = mvarWindow.PivotTable
         CompareTwoYears()
         Assert.NotSame(MyFirstTable, mvarTable)
-        Dim MyBars As List(Of C1.Win.C1Ribbon.RibbonToolBar) = mvarGroups.Single(Function(g) g.Name = "RGSnapshotView").Items.OfType(Of C1.Win.C1Ribbon.RibbonToolBar)().ToList()
-        Dim MyView As C1.Win.C1Ribbon.RibbonToolBar = MyBars.Single(Function(b) b.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Any())
-        Pick(MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonComboBox)().Single(), "Negative values")
-
-        MyView.Items.OfType(Of C1.Win.C1Ribbon.RibbonButton)().Single().PerformClick()
-
-        Dim MyFell As Integer() = Enumerable.Range(0, mvarRows.Length).Where(Function(i) CDbl(mvarTable.GetCellValue(mvarRows(i), mvarColumn)) < mvarCurrent(i)).ToArray()
-        Dim MyGrid As Cydalio.Win.OLAP.PowerPanelsGrid = mvarWindow.SnapshotExplorer.SimpleGrid
-        Assert.NotEmpty(MyFell)
-        Assert.Equal(MyFell.Length + 1, MyGrid.Rows.Count)
-        Assert.Equal(MyFell.Select(Function(i) mvarCurrent(i)).ToArray(), Enumerable.Range(1, MyFell.Length).Select(Function(r) CDbl(MyGrid.GetDataDisplay(r, 2))).ToArray())
+        DisplayListsTheCellsThatFell()
     End Sub
 
 End Class
