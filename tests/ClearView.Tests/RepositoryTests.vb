@@ -115,12 +115,26 @@ Public Class RepositoryTests
         Member(MyDialog, "ButtonOK").PerformClick()
     End Sub
 
-    ' The new user dialog: a guest user of the group Analysts, picked in the user group dialog.
-    Private Sub NewUser(ByVal MyDialog As Form)
+    ' The administration window's New User group, named Analysts in its dialog.
+    Private Sub NewUserGroup(ByVal MyWindow As Form)
+        OnDialog("FormRepositoryUserGroup", Sub(f)
+                                                 Member(f, "txtDisplayName").Text = "Analysts " & mvarName
+                                                 Member(f, "ButtonOK").PerformClick()
+                                             End Sub)
+        Member(MyWindow, "RBNewUsergroup").PerformClick()
+    End Sub
+
+    ' The new user dialog's boxes: a guest user, not from Active Directory.
+    Private Sub TypeUser(ByVal MyDialog As Form)
         Member(MyDialog, "ChkAD").Checked = False
         Member(MyDialog, "txtName").Text = "jane" & mvarName
         Member(MyDialog, "txtGuestName").Text = "jane" & mvarName
         Member(MyDialog, "txtGuestPassword").Text = "secret"
+    End Sub
+
+    ' The new user dialog: a guest user of the group Analysts, picked in the user group dialog.
+    Private Sub NewUser(ByVal MyDialog As Form)
+        TypeUser(MyDialog)
         OnDialog("FormSelectUserGroup", Sub(s)
                                             Dim MyList As ListView = CType(Member(s, "lvSelectDataSource"), ListView)
                                             Dim MyItem As ListViewItem = MyList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Analysts " & mvarName)
@@ -271,12 +285,8 @@ Public Class RepositoryTests
         Dim MyUsers As TreeView = Nothing
         OnDialog("RepositoryAdminWindow", Sub(w)
                                                MyUsers = CType(Member(w, "RepositoryUsersSource"), TreeView)
-                                               OnDialog("FormRepositoryUserGroup", Sub(f)
-                                                                                        Member(f, "txtDisplayName").Text = "Analysts " & mvarName
-                                                                                        Member(f, "ButtonOK").PerformClick()
-                                                                                    End Sub)
                                                w.BeginInvoke(Sub()
-                                                                 Member(w, "RBNewUsergroup").PerformClick()
+                                                                 NewUserGroup(w)
                                                                  OnDialog("FormRepositoryUser", AddressOf NewUser)
                                                                  Member(w, "RBNewUser").PerformClick()
                                                                  w.Close()
@@ -298,21 +308,14 @@ Public Class RepositoryTests
         Dim MyGroup As TreeNode = Nothing
         OnDialog("RepositoryAdminWindow", Sub(w)
                                                Dim MyUsers As TreeView = CType(Member(w, "RepositoryUsersSource"), TreeView)
-                                               OnDialog("FormRepositoryUserGroup", Sub(f)
-                                                                                        Member(f, "txtDisplayName").Text = "Analysts " & mvarName
-                                                                                        Member(f, "ButtonOK").PerformClick()
-                                                                                    End Sub)
                                                w.BeginInvoke(Sub()
-                                                                 Member(w, "RBNewUsergroup").PerformClick()
+                                                                 NewUserGroup(w)
                                                                  MyGroup = MyUsers.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Analysts " & mvarName)
                                                                  MenuClick(MyGroup, "Rename")
                                                                  MyUsers.GetType.GetMethod("Me_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(MyUsers,
                                                                      New Object() {MyUsers, New NodeLabelEditEventArgs(MyGroup, "Renamed " & mvarName)})
                                                                  OnDialog("FormRepositoryUser", Sub(u)
-                                                                                                    Member(u, "ChkAD").Checked = False
-                                                                                                    Member(u, "txtName").Text = "jane" & mvarName
-                                                                                                    Member(u, "txtGuestName").Text = "jane" & mvarName
-                                                                                                    Member(u, "txtGuestPassword").Text = "secret"
+                                                                                                    TypeUser(u)
                                                                                                     u.BeginInvoke(Sub()
                                                                                                                       Member(u, "ButtonOK").PerformClick()
                                                                                                                       ' Refused, the dialog stays open: the user cancels.
