@@ -97,9 +97,9 @@ Partial Public Class PowerWindow
                         oExcelError = CType(MyData, ApplicationError)
                         If MySender.Tag IsNot Nothing AndAlso MySender.Tag.GetType Is GetType(SmartPanel) Then
                             objSmartPanelC = CType(MySender.Tag, SmartPanel)
-                            If objSmartPanelC.StatusIndicators.Count > 0 Then objSmartPanelC.StatusIndicators(0).ErrorInfo = MyData
-                            If objSmartPanelC.StatusIndicators.Count > 0 AndAlso Not objSmartPanelC.StatusIndicators(0).ShowError Then
-                                objSmartPanelC.StatusIndicators(0).ShowError = True
+                            If objSmartPanelC.StatusIndicators.Count > 0 Then
+                                objSmartPanelC.StatusIndicators(0).ErrorInfo = MyData
+                                If Not objSmartPanelC.StatusIndicators(0).ShowError Then objSmartPanelC.StatusIndicators(0).ShowError = True
                             End If
                         End If
 

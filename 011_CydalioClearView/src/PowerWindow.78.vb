@@ -85,9 +85,9 @@ Partial Public Class PowerWindow
                     If MyData IsNot Nothing AndAlso MyData.GetType Is GetType(ApplicationError) Then
                         If MySender.Parent IsNot Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             Dim MyErrorPanel As SmartPanel = CType(MySender.Parent, SmartPanel)
-                            If MyErrorPanel.Indicators.Count > 0 Then MyErrorPanel.Indicators(0).Data = MyData
-                            If MyErrorPanel.Indicators.Count > 0 AndAlso Not MyErrorPanel.Indicators(0).IsError Then
-                                MyErrorPanel.Indicators(0).IsError = True
+                            If MyErrorPanel.Indicators.Count > 0 Then
+                                MyErrorPanel.Indicators(0).Data = MyData
+                                If Not MyErrorPanel.Indicators(0).IsError Then MyErrorPanel.Indicators(0).IsError = True
                             End If
                         End If
                         If Not IsDocumentChanged Then

@@ -127,10 +127,9 @@ Partial Public Class PowerWindow
 
                         If Not MySender.Parent Is Nothing AndAlso MySender.Parent.GetType Is GetType(SmartPanel) Then
                             ErrorPanel = CType(MySender.Parent, SmartPanel)
-                            If ErrorPanel.SubControls.Count > 0 Then ErrorPanel.SubControls(0).Tag = MyData
-
-                            If ErrorPanel.SubControls.Count > 0 AndAlso Not ErrorPanel.SubControls(0).Enabled Then
-                                ErrorPanel.SubControls(0).Enabled = True
+                            If ErrorPanel.SubControls.Count > 0 Then
+                                ErrorPanel.SubControls(0).Tag = MyData
+                                If Not ErrorPanel.SubControls(0).Enabled Then ErrorPanel.SubControls(0).Enabled = True
                             End If
                         End If
 
