@@ -175,7 +175,7 @@ Partial Public Class ReportGroup
                         ' Reports read only now already hold the new one: that one is returned.
                         Dim MyLoaded As Report = Me.Reports.FirstOrDefault(Function(r) r.ObjectGUID.Equals(Entity.ObjectGUID))
                         If MyLoaded IsNot Nothing Then Return MyLoaded
-                        If Not mvarReports Is Nothing AndAlso mvarReports.Count > 0 Then Me.Reports.Add(Entity)
+                        If mvarReports.Count > 0 Then Me.Reports.Add(Entity)
                         ' Only the first returned row is used. It joins Reports only when a read
                         ' has filled them (a failed read leaves them empty), and is returned.
                         Return Entity
@@ -226,7 +226,7 @@ Partial Public Class ReportGroup
                         ' Child groups read only now already hold the new one: that one is returned.
                         Dim MyLoaded As ReportGroup = Me.ReportGroups.FirstOrDefault(Function(g) g.ObjectGUID.Equals(Entity.ObjectGUID))
                         If MyLoaded IsNot Nothing Then Return MyLoaded
-                        If Not mvarReportGroups Is Nothing AndAlso mvarReportGroups.Count > 0 Then Me.ReportGroups.Add(Entity)
+                        If mvarReportGroups.Count > 0 Then Me.ReportGroups.Add(Entity)
                         Return Entity
                     Next
                 End If
